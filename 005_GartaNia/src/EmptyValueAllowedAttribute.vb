@@ -1,0 +1,8 @@
+''' <summary>
+''' Marker with no data, read by AttributeMethods.IsEmptyValueAllowed.
+''' </summary>
+Public Class EmptyValueAllowedAttribute
+    Inherits Attribute
+
+
+End Class

@@ -1,0 +1,13 @@
+Namespace Fundamentals.Enums
+    ''' <summary>
+    ''' Values 1 to 5 match the thousands blocks of AgendaMergeField; All = 0 has no block.
+    ''' </summary>
+    Public Enum AgendaMergeTemplateType
+        All = 0
+        Agenda_Total = 1
+        Agenda_Item
+        Agenda_Item_Decision
+        Agenda_Item_Outbox
+        Agenda_External
+    End Enum
+End Namespace

@@ -1,0 +1,14 @@
+Namespace Fundamentals.Enums
+    ''' <summary>
+    ''' Unknown = -1, so an unset value is AgendaFolder = 0.
+    ''' </summary>
+    Public Enum AgendaObjectType
+        Unknown = -1
+        AgendaFolder = 0
+        AgendaCommittee = 1
+        AgendaCommitteeChild = 2
+        AgendaMeeting = 3
+        AgendaMeetingWithItems = 4
+        AgendaItem = 5
+    End Enum
+End Namespace

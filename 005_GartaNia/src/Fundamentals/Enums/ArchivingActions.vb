@@ -1,0 +1,10 @@
+Namespace Fundamentals.Enums
+    ''' <summary>
+    ''' DoNotArchive = 0 is what an unset value holds.
+    ''' </summary>
+    Public Enum ArchivingActions
+        DoNotArchive = 0
+        Archive = 1
+        InheritedFromParent = 2
+    End Enum
+End Namespace

@@ -1,0 +1,10 @@
+Namespace Fundamentals.Enums
+    ''' <summary>
+    ''' Numbering starts at 1, so an unset value matches no member.
+    ''' </summary>
+    Public Enum DeliveryType
+        PartlyDigital = 1
+        Paper = 2
+        NotRelevant = 3
+    End Enum
+End Namespace

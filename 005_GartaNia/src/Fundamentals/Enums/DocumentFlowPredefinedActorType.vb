@@ -1,0 +1,12 @@
+Namespace Fundamentals.Enums
+    ''' <summary>
+    ''' User kinds are even (0, 2) and group kinds are odd (1, 3); User is the default.
+    ''' </summary>
+    Public Enum DocumentFlowPredefinedActorType
+        Unknown = -1
+        User = 0
+        Group = 1
+        UserPicker = 2
+        GroupPicker = 3
+    End Enum
+End Namespace

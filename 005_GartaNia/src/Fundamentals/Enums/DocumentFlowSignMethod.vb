@@ -1,0 +1,10 @@
+Namespace Fundamentals.Enums
+    ''' <summary>
+    ''' ADPassword takes 1 by position; None = 0 is the default.
+    ''' </summary>
+    Public Enum DocumentFlowSignMethod
+        None = 0
+        ADPassword
+
+    End Enum
+End Namespace

@@ -1,0 +1,10 @@
+Namespace Fundamentals.Enums
+    ''' <summary>
+    ''' Completed is 1 here but 2 in DocumentFlowActionStatus.
+    ''' </summary>
+    Public Enum DocumentFlowStatus
+        Active = 0
+        Completed = 1
+        Cancelled = 2
+    End Enum
+End Namespace

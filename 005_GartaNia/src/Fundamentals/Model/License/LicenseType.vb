@@ -1,0 +1,307 @@
+Namespace Fundamentals.Model.License
+  ''' <summary>
+  ''' Member values are fixed identifiers and do not follow declaration order. Display position
+  ''' comes from SortWeight instead; for example, CloudSolution = 25 has weight 4.
+  ''' </summary>
+  Public Enum LicenseType
+    ''' <summary>
+    ''' Undefined.
+    ''' </summary>
+    <SortWeight(0)>
+    Undefined = 0
+
+    ''' <summary>
+    ''' Concurrent Users.
+    ''' </summary>
+    <SortWeight(1)>
+    <CanBeEnabledFromLMOnly>
+    ConcurrentUsers = 1
+
+    ''' <summary>
+    ''' Created Users.
+    ''' </summary>
+    <SortWeight(2)>
+    <CanBeEnabledFromLMOnly>
+    CreatedUsers = 2
+
+    ''' <summary>
+    ''' SQL Express.
+    ''' </summary>
+    <SortWeight(3)>
+    <CanBeEnabledFromLMOnly>
+    SQLExpress = 30
+
+    ''' <summary>
+    ''' Cloud Solution.
+    ''' </summary>
+    <SortWeight(4)>
+    <CanBeEnabledFromLMOnly>
+    CloudSolution = 25
+
+    ''' <summary>
+    ''' Workflow.
+    ''' </summary>
+    <SortWeight(6)>
+    Workflow = 4
+
+    ''' <summary>
+    ''' WorkflowAdmin.
+    ''' </summary>
+    <SortWeight(7)>
+    <HideLicenseType>
+    WorkflowAdmin = 19
+
+    ''' <summary>
+    ''' Workflow Unlimited.
+    ''' </summary>
+    <SortWeight(5)>
+    WorkflowUnlimited = 27
+
+    ''' <summary>
+    ''' ScanNote Invoice Flow.
+    ''' </summary>
+    <SortWeight(9)>
+    ScanNoteInvoiceFlow = 28
+
+    ''' <summary>
+    ''' ScanNote Invoice Recognition.
+    ''' </summary>
+    <SortWeight(8)>
+    ScanNoteInvoiceRecognition = 29
+
+    ''' <summary>
+    ''' PdfCreator.
+    ''' </summary>
+    <SortWeight(11)>
+    PdfCreator = 5
+
+    ''' <summary>
+    ''' Encryption.
+    ''' </summary>
+    <SortWeight(13)>
+    Encryption = 6
+
+    ''' <summary>
+    ''' Client PdfConversion.
+    ''' </summary>
+    <SortWeight(12)>
+    ClientPdfConversion = 41
+
+    ''' <summary>
+    ''' SQLView. 
+    ''' </summary>
+    <SortWeight(14)>
+    SQLView = 7
+
+    ''' <summary>
+    ''' ProcessorSearch. 
+    ''' </summary>
+    <SortWeight(15)>
+    ProcessorSearch = 9
+
+    ''' <summary>
+    ''' ImageIndexing.
+    ''' </summary>
+    <SortWeight(16)>
+    ImageIndexing = 12
+
+    ''' <summary>
+    ''' VideoConversionServer.
+    ''' </summary>
+    <SortWeight(18)>
+    VideoConversionServer = 31
+
+    ''' <summary>
+    ''' Outlook Integration.
+    ''' </summary>
+    <HideLicenseType>
+    <SortWeight(21)>
+    OutlookIntegration = 10
+
+    ''' <summary>
+    ''' Mail List.
+    ''' </summary>
+    <SortWeight(22)>
+    MailList = 11
+
+    ''' <summary>
+    ''' LetterMerging.
+    ''' </summary>
+    <IsHiddenInCloudMode>
+    <SortWeight(23)>
+    LetterMerging = 18
+
+    ''' <summary>
+    ''' Log Module.
+    ''' </summary>
+    <SortWeight(33)>
+    LogModule = 13
+
+    ''' <summary>
+    ''' External Publish.
+    ''' </summary>
+    <SortWeight(24)>
+    ExternalPublish = 14
+
+    ''' <summary>
+    ''' SharePoint.
+    ''' </summary>
+    <SortWeight(25)>
+    SharePoint = 15
+
+    ''' <summary>
+    ''' SoftPhone Integration.
+    ''' </summary>
+    <SortWeight(26)>
+    SoftPhoneIntegration = 16
+
+    ''' <summary>
+    ''' ConvertToOffice2007
+    ''' </summary>
+    <SortWeight(20)>
+    ConvertToOffice2007 = 17
+
+    ''' <summary>
+    ''' Subscription.
+    ''' </summary>
+    <SortWeight(27)>
+    Subscription = 21
+
+    ''' <summary>
+    ''' Archiving.
+    ''' </summary>
+    <SortWeight(28)>
+    Archiving = 22
+
+    ''' <summary>
+    ''' IPhoneIntegration.
+    ''' </summary>
+    <SortWeight(29)>
+    iPhoneAPI = 23
+
+    ''' <summary>
+    ''' ExcelReference.
+    ''' </summary>
+    <SortWeight(30)>
+    <CanBeEnabledFromLMOnly>
+    ExcelReference = 20
+
+    ''' <summary>
+    ''' WebEditionBasic.
+    ''' </summary>
+    <SortWeight(31)>
+    WebEditionBasic = 24
+
+    ''' <summary>
+    ''' Automatic Discarding.
+    ''' </summary>
+    <SortWeight(32)>
+    AutomaticDiscarding = 26
+
+    ''' <summary>
+    ''' DailyMail.
+    ''' </summary>
+    <SortWeight(34)>
+    DailyMail = 32
+
+    '''CVR_integration      
+    <SortWeight(35)>
+    <CanBeEnabledFromLMOnly>
+    CVR_integration = 33
+
+    '''CPR_integration      
+    <SortWeight(36)>
+    CPR_integration = 34
+
+    '''FTP      
+    <SortWeight(37)>
+    Ftp = 35
+
+    ''' XmlCreator
+
+    <SortWeight(38)>
+    XmlCreator = 36
+
+
+    ''' EBoksIntegration
+
+    <SortWeight(39)>
+    EBoksIntegration = 37
+
+
+    ''' Agenda
+
+    <SortWeight(40)>
+    Agenda = 38
+
+    ''' Agenda Publish To Homepage
+
+    <SortWeight(41)>
+    <IsHiddenInCloudMode>
+    AgendaPublishToHomepage = 39
+
+
+    ''' PublishToFirstAgenda
+    <SortWeight(42)>
+    <CanBeEnabledFromLMOnly>
+    AgendaPublishToFirstAgenda = 49
+
+
+    ''' MapIntegration
+
+    <SortWeight(43)>
+    MapIntegration = 42
+
+    ''' PublicAccess
+
+    <SortWeight(44)>
+    PublicAccess = 43
+
+    ''' UseXLSXAsSource
+    <SortWeight(45)>
+    <IsHiddenInCloudMode>
+    UseXLSXAsSource = 44
+
+    ''' <summary>
+    ''' KontraktInLabels.
+    ''' </summary>
+    <SortWeight(46)>
+    <CanBeEnabledFromLMOnly>
+    KontraktInLabels = 45
+
+    ''' <summary>
+    ''' UnsecureConnection.
+    ''' </summary>
+    <SortWeight(47)>
+    <CanBeEnabledFromLMOnly>
+    UnsecureConnection = 46
+
+    ''' <summary>
+    ''' CurrencyManager.
+    ''' </summary>
+    <SortWeight(48)>
+    CurrencyManager = 47
+
+    ''' <summary>
+    ''' OneDrive.
+    ''' </summary>
+    <SortWeight(50)>
+    <CanBeEnabledFromLMOnly>
+    OneDrive = 50
+
+    ''' <summary>
+    ''' PDFUA.
+    ''' </summary>
+    <SortWeight(49)>
+    <SpecialModule>
+    PDFUA = 52
+
+    ''' <summary>
+    ''' TNO.
+    ''' </summary>
+    <SortWeight(51)>
+    <SpecialModule>
+    TNO = 53
+
+  End Enum
+End Namespace

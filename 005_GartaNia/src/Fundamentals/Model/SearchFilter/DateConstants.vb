@@ -1,0 +1,28 @@
+Namespace Fundamentals.Model.SearchFilter
+
+	<Obsolete("Use Model.CustomTimePeriod. This Enum is only for backward compatibility")>
+	Public Enum DateConstants
+		Unknown = -1
+		''' <summary>
+		''' The default value is Today, not Unknown; following members count 1 to 16.
+		''' </summary>
+		Today = 0
+		Yestersday
+		ThisWeek
+		ThisMonth
+		ThisYear
+		LastWeek
+		LastMonth
+		LastYear
+		Tomorrow
+		Last7Days
+		Next7Days
+		Last14Days
+		Next14Days
+		Last30Days
+		Next30Days
+		Last365Days
+		Next365Days
+	End Enum
+
+End Namespace

@@ -1,0 +1,6 @@
+''' <summary>
+''' Marker with no data, read by AttributeMethods.IsNotSupportedInFieldExtractor.
+''' </summary>
+Public Class NotSupportedInFieldExtractorAttribute
+    Inherits Attribute
+End Class

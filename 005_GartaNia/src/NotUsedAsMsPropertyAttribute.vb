@@ -1,0 +1,6 @@
+''' <summary>
+''' Marker with no data, read by AttributeMethods.IsNotUsedAsMsProperty.
+''' </summary>
+Public Class NotUsedAsMsPropertyAttribute
+    Inherits Attribute
+End Class

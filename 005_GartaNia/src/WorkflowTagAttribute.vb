@@ -1,0 +1,8 @@
+''' <summary>
+''' Marker with no data; only its presence on a member counts.
+''' </summary>
+Public Class WorkflowTagAttribute
+    Inherits Attribute
+
+
+End Class

@@ -1,0 +1,12 @@
+Namespace Enums
+''' <summary>
+''' Unknown is -1, so the default value 0 means CompanyAddress.
+''' </summary>
+public enum AddressType
+    Unknown = -1
+    CompanyAddress = 0
+    PersonAddress = 1
+    PrimaryPersonAddress = 2
+    ParentCompanyAddress = 3
+End Enum
+End Namespace

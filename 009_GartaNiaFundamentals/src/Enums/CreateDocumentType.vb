@@ -1,0 +1,11 @@
+Namespace Enums
+''' <summary>
+''' Unknown is -1, so the default value 0 is Draft.
+''' </summary>
+public enum CreateDocumentType
+    Unknown = -1
+    Draft = 0
+    Publish = 1
+    Custom = 2
+End Enum
+End Namespace

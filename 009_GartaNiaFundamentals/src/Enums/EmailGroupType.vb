@@ -1,0 +1,13 @@
+Namespace Enums
+Public Enum EmailGroupType
+    ''' <summary>
+    ''' The default value 0 is Subject, not Undefined.
+    ''' </summary>
+    Undefined = -1 ' Not defined
+    Subject = 0
+    Sender = 1
+    Recipient = 2
+    SentDate = 3
+    SentDateConversations = 4
+End Enum
+End Namespace

@@ -1,0 +1,29 @@
+Namespace Enums
+''' <summary>
+''' Explicit values 0 to 16; None = 0 is what an unset field holds.
+''' </summary>
+Public Enum NodeKind
+	None = 0
+	DestinationFolderNode = 1
+	MatchingProjectsNode = 2
+	LastArchivedNode = 3
+	MRUNode = 4
+	SearchByNumber = 5
+	SearchByContact = 6
+
+	KeywordAttachFile = 7
+	KeywordAttachDocument = 8
+
+	MRUFileOnKeywordAttachSelect = 9
+	MRUDocumentOnKeywordAttachSelect = 10
+
+	SearchResult = 11
+	FavouriteFolder = 12
+	DailyMailRootWithDocuments = 13
+	ImportAsShortcut = 14
+
+	OrganizationalUnit = 15 'n/i
+
+	SearchByFreeText = 16
+End Enum
+End Namespace

@@ -1,0 +1,13 @@
+Namespace Enums
+''' <summary>
+''' Explicit values 0 to 5; None = 0 is the unset default.
+''' </summary>
+Public Enum SourceOfCallTheMethod
+	None = 0
+	OUTree_AfterNodeSelect = 1
+	Tab_CheckedChanged = 2
+	OrganizationButtonItem_Click = 3
+	Action_AfterExectute = 4
+	OUTree_GotFocus = 5
+End Enum
+End Namespace

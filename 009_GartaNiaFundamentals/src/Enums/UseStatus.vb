@@ -1,0 +1,10 @@
+Namespace Enums
+''' <summary>
+''' NotInUse = 0 is the unset default; 1 and 2 are both in use.
+''' </summary>
+Public Enum UseStatus
+	NotInUse = 0
+	UsedCanBeDeleted = 1
+	UsedCanNotBeDeleted = 2
+End Enum
+End Namespace

@@ -1,0 +1,17 @@
+Namespace Exceptions
+Partial Public Class Document
+ ''' <summary>
+ ''' Raised when a document cannot be locked. It carries only the message.
+ ''' </summary>
+ Public Class CannotLockDocumentException
+    Inherits Exception
+
+    Public Sub New(ByVal message As String)
+      MyBase.New(message)
+    End Sub
+
+	 
+
+  End Class
+End Class
+End Namespace

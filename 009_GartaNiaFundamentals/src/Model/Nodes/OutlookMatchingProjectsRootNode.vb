@@ -1,0 +1,29 @@
+Imports GartaNia.Fundamentals.Enums
+Imports GartaNia.Fundamentals.Interfaces
+Imports GartaNia.Fundamentals.Exceptions
+Imports GartaNia.Fundamentals.SharedMethods
+
+Namespace Model.Nodes
+    ''' <summary>
+    ''' Sidebar root for matching projects. OutlookBase.CreateMatchingProjectsRoot gives it Id -2
+    ''' and its flags; Create returns a bare node without them.
+    ''' </summary>
+    Public Class OutlookMatchingProjectsRootNode
+        Inherits OutlookBase
+        Friend Sub New(ByVal provider As Provider)
+            MyBase.New(provider)
+            Me.NodeType = NodeType.MatchingProjectsNode
+        End Sub
+        Public Shared Function Create(ByVal provider As Provider) As OutlookMatchingProjectsRootNode
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return New OutlookMatchingProjectsRootNode(provider)
+        End Function
+
+        Public Overrides ReadOnly Property Image() As GartaNia.Fundamentals.Enums.Images
+            Get
+                Return Images.Unknown
+            End Get
+        End Property
+    End Class
+
+End Namespace

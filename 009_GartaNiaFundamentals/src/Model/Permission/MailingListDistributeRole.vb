@@ -1,0 +1,64 @@
+Imports GartaNia.Fundamentals.Enums
+
+Namespace Model.Permission
+
+  ''' <summary>
+  ''' Role kind for distributing mailing lists. The shared Role code tells it apart from
+  ''' MailingListRole by RoleType.
+  ''' </summary>
+  Public Class MailingListDistributeRole
+    Inherits Role
+
+#Region " Constructors (Private)"
+
+    Friend Sub New(ByVal provider As Provider)
+      MyBase.New(provider)
+    End Sub
+
+#End Region
+
+#Region " Constructors (Public)"
+
+    ''' <summary>
+    ''' Callers outside the assembly must use this factory, which rejects a Nothing provider before
+    ''' construction.
+    ''' </summary>
+    Public Shared Function Create(ByVal provider As Provider) As MailingListDistributeRole
+      If provider Is Nothing Then Throw New ArgumentNullException("provider")
+      Return New MailingListDistributeRole(provider)
+    End Function
+
+#End Region
+
+#Region " Properties "
+
+#End Region
+
+#Region " Methods "
+
+#End Region
+
+#Region " Properties & Methods (Overriding)"
+
+    Public Overrides ReadOnly Property RoleType As RoleType
+      Get
+        Return Enums.RoleType.MailingListDistributeRole
+      End Get
+    End Property
+
+#End Region
+
+#Region " Class Methods "
+
+    ''' <summary>
+    ''' Provider is not checked, so Nothing fails when it is used.
+    ''' </summary>
+    Public Shared Function LoadAll(ByVal provider As Provider) As GartaNiaObjectList(Of MailingListDistributeRole)
+      Return provider.Role.LoadAllMailingListDistributeRoles()
+    End Function
+
+#End Region
+
+  End Class
+
+End Namespace

@@ -1,0 +1,45 @@
+Imports GartaNia.Fundamentals.Enums
+Imports GartaNia.Fundamentals.Model.Favourites
+Imports System.Xml
+
+Namespace Model.Providers.Favourites
+	''' <summary>
+	''' Abstract store for each user's favourite tabs.
+	''' </summary>
+	Public MustInherit Class FavouriteTab
+		Inherits ProviderBase(Of Favourites.FavouriteTab)
+
+#Region "Public methods"
+
+		Public MustOverride Function Save(favouriteTab As Favourites.FavouriteTab) As Integer
+		Public MustOverride Sub Delete(favouriteTabId As Integer)
+		''' <summary>
+		''' showAll defaults to False. The default is compiled into each caller, and overrides must
+		''' repeat it.
+		''' </summary>
+		Public MustOverride Function LoadByUserId(userId As Integer, Optional showAll As Boolean = False) As GartaNiaObjectList(Of Favourites.FavouriteTab)
+		''' <summary>
+		''' This is a separate query from LoadByUserId and has no showAll switch.
+		''' </summary>
+		Public MustOverride Function LoadAllowedByUserId(userId As Integer) As GartaNiaObjectList(Of Favourites.FavouriteTab)
+		Public MustOverride Function LoadById(favouriteTabId As Integer) As Favourites.FavouriteTab
+		''' <summary>
+		''' Saves the order of the whole list in one call; Save handles a single tab.
+		''' </summary>
+		Public MustOverride Sub SaveSort(favouriteTabs As GartaNiaObjectList(Of Favourites.FavouriteTab))
+#End Region
+
+#Region "Constructor and methods"
+
+		Sub New(provider As Provider)
+			MyBase.New(provider)
+		End Sub
+
+		Overrides Function FromXml(currentElement As XmlElement) As Favourites.FavouriteTab
+			Return Favourites.FavouriteTab.FromXml(Me.Provider, currentElement)
+		End Function
+
+#End Region
+
+	End Class
+End Namespace

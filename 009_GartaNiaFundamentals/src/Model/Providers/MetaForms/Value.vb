@@ -1,0 +1,28 @@
+Imports GartaNia.Fundamentals.Model.MetaForms
+Imports System.Xml
+
+Namespace Model.Providers.MetaForms
+
+  ''' <summary>
+  ''' MustInherit with no abstract members, so a subclass is needed to create one, and only this
+  ''' assembly can supply it.
+  ''' </summary>
+  Public MustInherit Class Value
+    Inherits ProviderBase(Of GartaNia.Fundamentals.Model.MetaForms.Value)
+
+#Region " Constructor(s) "
+
+    Friend Sub New(provider As Provider)
+      MyBase.New(provider)
+    End Sub
+
+    Public Overrides Function FromXml(currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.MetaForms.Value
+      Return GartaNia.Fundamentals.Model.MetaForms.Value.FromXml(Provider, currentElement)
+    End Function
+
+#End Region ' Constructor(s)
+
+
+  End Class
+
+End Namespace

@@ -1,0 +1,110 @@
+Imports System.Xml
+Imports GartaNia.Fundamentals.Model.Providers
+Imports GartaNia.Fundamentals.Model
+
+Namespace Model.SearchFilter
+
+
+  ''' <summary>
+  ''' Location filter that keeps only its position and removable flag and adds no query clause or
+  ''' summary item.
+  ''' </summary>
+  Public Class SearchFilterAddressbookLocation
+
+    Inherits SearchFilterItem
+
+#Region "Life Cycle"
+
+    Friend Sub New(ByVal provider As Model.Provider)
+      MyBase.New(provider)
+    End Sub
+
+
+    Public Shared Function Create(provider As Provider) As SearchFilterAddressbookLocation
+
+      If provider Is Nothing Then
+        Throw New ArgumentNullException(NameOf(provider))
+      End If
+
+      Dim returnObject As New SearchFilterAddressbookLocation(provider)
+
+      Return returnObject
+
+    End Function
+
+#End Region
+
+#Region "Properties"
+
+    Public Overrides ReadOnly Property ToFilter(ByVal skipXFilter As Boolean, noiseWords As List(Of String)) As String
+      Get
+        Return String.Empty
+      End Get
+    End Property
+
+    Overrides ReadOnly Property ToUserFriendlyFilter As List(Of FilterItem)
+      Get
+        ' Returns Nothing rather than an empty list, so callers must check for Nothing.
+        Return Nothing
+      End Get
+    End Property
+
+
+#End Region
+
+#Region "Public Functions"
+
+    Public Overrides Sub Clear()
+    End Sub
+
+#End Region
+
+#Region "Protected Functions"
+    ''' <summary>
+    ''' Always reports the filter as not empty.
+    ''' </summary>
+    Protected Function IsEmpty() As Boolean
+      Return False
+    End Function
+#End Region
+
+#Region "Serialization"
+
+    Overrides Function ToXml(parentElement As XmlElement) As XmlElement
+      Dim element As XmlElement = MyBase.ToXml(parentElement)
+
+      SetAttribute(element, "filterPosition", Me.FilterPosition)
+      SetAttribute(element, "removable", Me.Removable)
+
+      Return element
+    End Function
+
+
+    ''' <summary>
+    ''' Throws on a null provider. A missing attribute leaves the default for filterPosition or
+    ''' removable.
+    ''' </summary>
+    Public Shared Function FromXml(provider As Provider, currentElement As XmlElement) As SearchFilterAddressbookLocation
+      If provider Is Nothing Then
+        Throw New ArgumentNullException(NameOf(provider))
+      End If
+
+      Dim returnObject As New SearchFilterAddressbookLocation(provider)
+
+      If currentElement.Attributes("filterPosition") IsNot Nothing Then
+        returnObject.FilterPosition = SerializableObject.GetInteger(currentElement, "filterPosition")
+      End If
+
+      If currentElement.Attributes("removable") IsNot Nothing Then
+        returnObject.Removable = SerializableObject.GetBoolean(currentElement, "removable")
+      End If
+
+      Return returnObject
+    End Function
+
+
+#End Region
+
+  End Class
+
+End Namespace

@@ -1,0 +1,12 @@
+Namespace Model.Web
+  ''' <summary>
+  ''' Marker attribute with no members; only its presence on a target carries meaning.
+  ''' </summary>
+  Public Class WebMenuDesignAreaTypeAttribute
+    Inherits Attribute
+  End Class
+
+  Public Class WebMenuDesignMandatoryAttribute
+    Inherits Attribute
+  End Class
+End Namespace

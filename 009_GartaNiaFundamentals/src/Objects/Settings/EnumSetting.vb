@@ -1,0 +1,12 @@
+Namespace Objects.Settings
+
+
+''' <summary>
+''' Declares no members beyond those it inherits from Setting.
+''' </summary>
+Public Class EnumSetting
+    Inherits Setting
+
+End Class
+
+End Namespace

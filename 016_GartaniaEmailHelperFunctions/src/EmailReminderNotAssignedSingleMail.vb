@@ -1,0 +1,91 @@
+Imports GartaNia.Fundamentals
+Imports GartaNia.Fundamentals.Model.Users
+
+''' <summary>
+''' Reminder for a single private task. It uses the same four columns as the list mail, always
+''' with exactly one data row.
+''' </summary>
+Public Class EmailReminderNotAssignedSingleMail
+	Inherits EmailContent
+
+	Private Const EMAIL_TYPE As Fundamentals.Model.Notification.NotificationEmailSentDates.EmailTypes = Fundamentals.Model.Notification.NotificationEmailSentDates.EmailTypes.ReminderNotAssigned
+
+	Private _Notification As Model.Notification.TaskNotification
+
+	Public Sub New(ByVal user As UserInformation, ByVal notification As Model.Notification.TaskNotification, ByVal webServer As String)
+		MyBase.New(webServer, user.Language)
+		Me.User = user
+		_Notification = notification
+
+	End Sub
+
+	Public Property Notification() As Model.Notification.TaskNotification
+		Get
+			Return _Notification
+		End Get
+		Set(ByVal Value As Model.Notification.TaskNotification)
+			_Notification = Value
+		End Set
+	End Property
+
+	Protected Overrides ReadOnly Property FirstRowText As String
+		Get
+			Return Fundamentals.Label.GetLabel("@ns_ThisTaskisPrivate", User.Language)
+		End Get
+	End Property
+
+	Protected Overrides ReadOnly Property LastRowText As String
+		Get
+			Return Fundamentals.Label.GetLabel("@ns_ClickToSeeTheSubjectInDn", User.Language, {GetTaskURL()})
+		End Get
+	End Property
+
+	Protected Overrides Sub FillTable()
+		AddHead()
+		Dim body As New EmailContent.HtmlElement("body")
+		Controls.Add(body)
+
+		Dim maintable = GetMainTable()
+		Dim firstRow = New EmailContent.HtmlTableRow
+		Dim cell = New EmailContent.HtmlTableCell
+		' Colons are replaced only in the intro label. The link text is added after the
+		' replace, so its URL keeps its colon.
+		cell.InnerHtml = FirstRowText.Replace(":", ".") & " " & LastRowText & "<br><br>"
+		firstRow.AddCell(cell)
+		maintable.AddRow(firstRow)
+
+		Dim row = New EmailContent.HtmlTableRow
+		Dim cell2 = New EmailContent.HtmlTableCell
+
+		Dim table = GetDataTable()
+		Dim headerRow = New EmailContent.HtmlTableRow()
+		' With no assigned column, the data row below must add exactly these four cells in
+		' this order.
+		AddHeaderSubject(headerRow)
+		AddHeaderDueDate(headerRow)
+		AddHeaderPriority(headerRow)
+		AddHeaderTaskType(headerRow)
+
+		table.AddRow(headerRow)
+
+		Dim dataRow As New EmailContent.HtmlTableRow
+		AddDataHtml(dataRow, GetTaskURL(_Notification.NotificationId.ToString(), Notification.Subject))
+		' Compares dates only, in server local time. A due date of yesterday is marked
+		' overdue; today is not.
+		If _Notification.DueDate.Date < Date.Now.Date Then
+			AddData(dataRow, _Notification.DueDate, True)
+		Else
+			AddData(dataRow, _Notification.DueDate, False)
+		End If
+		AddData(dataRow, _Notification.Priority.ToString)
+		AddData(dataRow, GetTypeTaskName(_Notification))
+
+		table.AddRow(dataRow)
+
+		cell2.Children.Add(table)
+		row.AddCell(cell2)
+		maintable.AddRow(row)
+		body.Children.Add(maintable)
+	End Sub
+
+End Class

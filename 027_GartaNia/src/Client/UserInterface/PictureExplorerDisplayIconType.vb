@@ -1,0 +1,11 @@
+Namespace Client.UserInterface
+Public Enum PictureExplorerDisplayIconType
+    ''' <summary>
+    ''' None is -1 so that zero, the default, means MediumIcons.
+    ''' </summary>
+    None = -1
+    MediumIcons = 0
+    LargeIcons = 1
+    Filmstrip = 2
+End Enum
+End Namespace

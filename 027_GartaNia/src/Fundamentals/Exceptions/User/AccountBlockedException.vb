@@ -1,0 +1,22 @@
+Namespace Fundamentals.Exceptions.User
+
+    ''' <summary>
+    ''' Throws if user try to get Account but ut blocked
+    ''' </summary>
+    Public Class AccountBlockedException
+        Inherits System.Exception
+
+#Region "Methods"
+
+        ''' <summary>
+        ''' Only a message is kept; no inner exception can be attached.
+        ''' </summary>
+        Public Sub New(message As String)
+            MyBase.New(message)
+        End Sub
+
+#End Region 'Methods
+
+    End Class
+
+End Namespace

@@ -1,0 +1,42 @@
+Imports GartaNia.Fundamentals.Model
+
+''' <summary>
+''' Shared cache of committee member lists keyed by committee id. It has no time-out, and only
+''' ClearCache empties it.
+''' </summary>
+Public Class AgendaCommitteeMemberCache
+#Region "   Properties"
+    Private Shared _CommitteeMemberCache As GartaNiaDictionary(Of Integer, GartaNiaObjectList(Of Agenda.CommitteeMember))
+    Private Shared Property CommitteeMemberCache() As GartaNiaDictionary(Of Integer, GartaNiaObjectList(Of Agenda.CommitteeMember))
+        Get
+            If _CommitteeMemberCache Is Nothing Then
+                _CommitteeMemberCache = New GartaNiaDictionary(Of Integer, GartaNiaObjectList(Of Agenda.CommitteeMember))
+            End If
+
+            Return _CommitteeMemberCache
+        End Get
+        Set(value As GartaNiaDictionary(Of Integer, GartaNiaObjectList(Of Agenda.CommitteeMember)))
+            _CommitteeMemberCache = value
+        End Set
+    End Property
+#End Region
+
+#Region "   Public methods"
+    Public Shared Sub ClearCache()
+        _CommitteeMemberCache = Nothing
+    End Sub
+
+    Public Shared Function LoadByCommitteeId(provider As Provider, committeeId As Integer) As GartaNiaObjectList(Of Agenda.CommitteeMember)
+        If CommitteeMemberCache.ContainsKey(committeeId) Then
+            Return CommitteeMemberCache(committeeId)
+        Else
+            Dim result As GartaNiaObjectList(Of Agenda.CommitteeMember) = Agenda.CommitteeMember.LoadByCommitteeId(provider, committeeId)
+            ' A null load is stored as an empty list, so a committee without members is queried
+            ' once and callers can always iterate the result.
+            If result Is Nothing Then result = New GartaNiaObjectList(Of Agenda.CommitteeMember)
+            CommitteeMemberCache.Add(committeeId, result)
+            Return result
+        End If
+    End Function
+#End Region
+End Class

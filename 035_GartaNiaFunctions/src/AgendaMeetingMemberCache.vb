@@ -1,0 +1,42 @@
+Imports GartaNia.Fundamentals.Model
+
+''' <summary>
+''' Shared cache of meeting member lists keyed by meeting id. It has no time-out, and only
+''' ClearCache empties it.
+''' </summary>
+Public Class AgendaMeetingMemberCache
+#Region "   Properties"
+    Private Shared _MeetingMemberCache As GartaNiaDictionary(Of Integer, GartaNiaObjectList(Of Agenda.AgendaMeetingMember))
+    Private Shared Property MeetingMemberCache() As GartaNiaDictionary(Of Integer, GartaNiaObjectList(Of Agenda.AgendaMeetingMember))
+        Get
+            If _MeetingMemberCache Is Nothing Then
+                _MeetingMemberCache = New GartaNiaDictionary(Of Integer, GartaNiaObjectList(Of Agenda.AgendaMeetingMember))
+            End If
+
+            Return _MeetingMemberCache
+        End Get
+        Set(value As GartaNiaDictionary(Of Integer, GartaNiaObjectList(Of Agenda.AgendaMeetingMember)))
+            _MeetingMemberCache = value
+        End Set
+    End Property
+#End Region
+
+#Region "   Public methods"
+    Public Shared Sub ClearCache()
+        AgendaMeetingMemberCache._MeetingMemberCache = Nothing
+    End Sub
+
+    Public Shared Function LoadByMeetingId(provider As Provider, meetingId As Integer) As GartaNiaObjectList(Of Agenda.AgendaMeetingMember)
+        If MeetingMemberCache.ContainsKey(meetingId) Then
+            Return MeetingMemberCache(meetingId)
+        Else
+            Dim result As GartaNiaObjectList(Of Agenda.AgendaMeetingMember) = Agenda.AgendaMeetingMember.LoadByMeetingId(provider, meetingId)
+            ' A null load becomes a cached empty list, so a meeting without members is not queried
+            ' again until ClearCache and callers always receive a list.
+            If result Is Nothing Then result = New GartaNiaObjectList(Of Agenda.AgendaMeetingMember)
+            MeetingMemberCache.Add(meetingId, result)
+            Return result
+        End If
+    End Function
+#End Region
+End Class

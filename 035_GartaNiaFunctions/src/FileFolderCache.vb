@@ -1,0 +1,58 @@
+Imports GartaNia.Fundamentals.Model
+
+
+''' <summary>
+''' Shared cache of file folders keyed by id, used by every provider until ClearCache sets it to
+''' Nothing.
+''' </summary>
+Public Class FileFolderCache
+
+
+#Region "Private members"
+
+  Private Shared _FileFolderCache As GartaNiaDictionary(Of Integer, FileFolder)
+
+#End Region
+
+
+#Region "Properties"
+
+  Public Shared Property FileFolderCache As GartaNiaDictionary(Of Integer, FileFolder)
+    Get
+      If _FileFolderCache Is Nothing Then _FileFolderCache = New GartaNiaDictionary(Of Integer, FileFolder)()
+      Return _FileFolderCache
+    End Get
+    Set(ByVal value As GartaNiaDictionary(Of Integer, FileFolder))
+      _FileFolderCache = value
+    End Set
+  End Property
+
+#End Region
+
+
+#Region "Public Methods"
+
+  Public Shared Sub ClearCache()
+    _FileFolderCache = Nothing
+  End Sub
+
+  Public Shared Function LoadFileFolderById(ByVal provider As Provider, ByVal fileFolderId As Integer) As FileFolder
+
+    Dim loadedFolder As FileFolder
+
+    If FileFolderCache.ContainsKey(fileFolderId) Then
+      loadedFolder = FileFolderCache(fileFolderId)
+    Else
+      ' Folders are cached in the form loaded with the False option.
+      loadedFolder = FileFolder.LoadById(provider, fileFolderId, False)
+      ' A Nothing result is not cached, so a missing folder is queried again each time.
+      If loadedFolder IsNot Nothing Then FileFolderCache.Add(loadedFolder.Id, loadedFolder)
+    End If
+
+    Return loadedFolder
+
+  End Function
+
+#End Region
+
+End Class
