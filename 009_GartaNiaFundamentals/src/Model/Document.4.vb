@@ -17,7 +17,7 @@ Partial Public Class Document
     ''' Shadows hides the base FromXml, so a call made through GartaNiaObject does not reach this
     ''' one.
     ''' </summary>
-    Public Shared Shadows Function FromXml(provider As Providers.Provider, parentElement As System.Xml.XmlElement, name As String) As Document
+    Public Shared Shadows Function FromXml(provider As GartaNia.Fundamentals.Model.Provider, parentElement As System.Xml.XmlElement, name As String) As Document
 
         If parentElement.HasChildNodes Then
             For Each item As System.Xml.XmlNode In parentElement.ChildNodes
@@ -602,7 +602,7 @@ Partial Public Class Document
     End Function
 
     ' added UploadPath (in user friendly conventions so it is not needed for FromXml)
-    Public Shared Function FromUserFriendlyXml(provider As Providers.Provider, currentElement As Xml.XmlElement, version As String) As Document
+    Public Shared Function FromUserFriendlyXml(provider As GartaNia.Fundamentals.Model.Provider, currentElement As Xml.XmlElement, version As String) As Document
 
         ' Only "1.0" is recognised. Any other string reaches Case Else and throws
         ' NotImplementedException naming the type and the version. That includes Nothing, which VB
@@ -617,7 +617,7 @@ Partial Public Class Document
 
     End Function
 
-    Protected Shared Function FromUserFriendlyXmlVersion1_0(provider As Providers.Provider, currentElement As Xml.XmlElement) As Document
+    Protected Shared Function FromUserFriendlyXmlVersion1_0(provider As GartaNia.Fundamentals.Model.Provider, currentElement As Xml.XmlElement) As Document
         ' currentElement is passed directly to the two-argument FromXml, rather than being
         ' searched by child name as in the three-argument overload above.
         Dim result = FromXml(provider, currentElement)

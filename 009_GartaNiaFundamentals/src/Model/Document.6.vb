@@ -5,7 +5,7 @@ Namespace Model
     Inherits GartaNiaObject
 
 #Region " XmlSerializable "
-    Public Shared Function FromXml(ByVal provider As Providers.Provider, ByVal currentElement As System.Xml.XmlElement) As Document
+    Public Shared Function FromXml(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal currentElement As System.Xml.XmlElement) As Document
       ' The expected tag is the class name taken from GetType, so renaming the class changes which
       ' XML elements are accepted. Any other tag throws ArgumentException before anything is read.
       If currentElement.Name <> GetType(Document).Name Then
@@ -596,7 +596,7 @@ Namespace Model
     ''' This throws ArgumentNullException for a null provider. The document id is passed through
     ''' without any range check.
     ''' </summary>
-    Public Shared Function GetDocumentContent(ByVal provider As Providers.Provider, ByVal documentId As Integer) As Byte()
+    Public Shared Function GetDocumentContent(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal documentId As Integer) As Byte()
       If provider Is Nothing Then Throw New ArgumentNullException("provider")
       Return provider.Document.GetDocumentContent(documentId)
     End Function
@@ -605,7 +605,7 @@ Namespace Model
     ''' Takes the user id first and the record id second. MarkDocumentAsViewedByUser takes the
     ''' document id first and the user id second, so check the order when passing both.
     ''' </summary>
-    Public Shared Sub UpdateMRU(provider As Providers.Provider, userId As Integer, recordId As Integer)
+    Public Shared Sub UpdateMRU(provider As GartaNia.Fundamentals.Model.Provider, userId As Integer, recordId As Integer)
       If provider Is Nothing Then Throw New ArgumentNullException("provider")
       provider.Document.UpdateMRU(userId, recordId)
     End Sub
@@ -616,7 +616,7 @@ Namespace Model
     ''' <summary>
     ''' Unlike UpdateMRU, the document id comes first and the user id second.
     ''' </summary>
-    Public Shared Sub MarkDocumentAsViewedByUser(provider As Providers.Provider, documentId As Integer, userId As Integer)
+    Public Shared Sub MarkDocumentAsViewedByUser(provider As GartaNia.Fundamentals.Model.Provider, documentId As Integer, userId As Integer)
       If provider Is Nothing Then Throw New ArgumentNullException("provider")
       provider.Document.MarkDocumentAsViewedByUser(documentId, userId)
     End Sub
@@ -624,7 +624,7 @@ Namespace Model
     ''' <summary>
     ''' This marks the document as viewed without naming a user, unlike MarkDocumentAsViewedByUser.
     ''' </summary>
-    Public Shared Sub MarkDocumentAsViewed(provider As Providers.Provider, documentId As Integer)
+    Public Shared Sub MarkDocumentAsViewed(provider As GartaNia.Fundamentals.Model.Provider, documentId As Integer)
       If provider Is Nothing Then Throw New ArgumentNullException("provider")
       provider.Document.MarkDocumentAsViewed(documentId)
     End Sub

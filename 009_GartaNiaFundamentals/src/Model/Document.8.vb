@@ -18,7 +18,7 @@ Namespace Model
         Implements IAddigionalLogArgumentsSupport
         Implements IObjectWithConversations
 
-        Public Shared Function CreateDocumentFromUploadedOfficeFile(ByVal provider As Providers.Provider, ByVal document As Document, ByVal uploadFileName As String, ByVal key As String, ByVal cultureName As String, ByVal starttWF As Boolean, ByVal copyPartsToParentFile As CopyPartsFromDocumentToParentFile, ByVal keepCheckedOut As Boolean, ByVal createDocumentType As CreateDocumentType, ByVal description As String) As Document
+        Public Shared Function CreateDocumentFromUploadedOfficeFile(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal document As Document, ByVal uploadFileName As String, ByVal key As String, ByVal cultureName As String, ByVal starttWF As Boolean, ByVal copyPartsToParentFile As CopyPartsFromDocumentToParentFile, ByVal keepCheckedOut As Boolean, ByVal createDocumentType As CreateDocumentType, ByVal description As String) As Document
             If provider Is Nothing Then Throw New ArgumentNullException("provider")
 
             ' Only a web-service provider with a logged-in user loads the upload file's content
@@ -28,7 +28,7 @@ Namespace Model
             Return provider.Document.CreateDocumentFromUploadedOfficeFile(document, uploadFileName, key, cultureName, starttWF, copyPartsToParentFile, keepCheckedOut, createDocumentType, description)
         End Function
 
-        Public Shared Function CreateNativeDocument(ByVal provider As Providers.Provider, ByVal document As Document, ByVal webComment As Web.WebComment, ByVal key As String, ByVal createType As CreateDocumentType, ByVal comment As String, ByVal versionLogAction As Enums.DocumentVersionLogAction, ByVal formDesign As Model.MetaForms.Form) As Document
+        Public Shared Function CreateNativeDocument(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal document As Document, ByVal webComment As Web.WebComment, ByVal key As String, ByVal createType As CreateDocumentType, ByVal comment As String, ByVal versionLogAction As Enums.DocumentVersionLogAction, ByVal formDesign As Model.MetaForms.Form) As Document
             If provider Is Nothing Then Throw New ArgumentNullException("provider")
 
             ' Custom data and parts are built from the form design before the document is saved,
@@ -45,7 +45,7 @@ Namespace Model
             Return document
         End Function
 
-        Private Shared Function CreateNativeDocumentInternal(ByVal provider As Providers.Provider, ByVal document As Document, ByVal webComment As Web.WebComment, ByVal key As String, ByVal cultureName As String, ByVal createType As CreateDocumentType, ByVal comment As String, ByVal versionLogAction As Enums.DocumentVersionLogAction) As Document
+        Private Shared Function CreateNativeDocumentInternal(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal document As Document, ByVal webComment As Web.WebComment, ByVal key As String, ByVal cultureName As String, ByVal createType As CreateDocumentType, ByVal comment As String, ByVal versionLogAction As Enums.DocumentVersionLogAction) As Document
             document.Deleted = False
             document.Name = document.Name
             document.Extension = document.Extension
@@ -134,7 +134,7 @@ Namespace Model
         ''' folder or another document. It returns the owning file. A passed parentFile or
         ''' parentFolder is reused only when its id matches, which saves a load.
         ''' </summary>
-        Public Shared Function GetParentFileAndFillDocumentForCreation(ByVal provider As Providers.Provider, ByVal document As Document, Optional ByVal parentFile As File = Nothing, Optional ByVal parentFolder As FileFolder = Nothing) As File
+        Public Shared Function GetParentFileAndFillDocumentForCreation(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal document As Document, Optional ByVal parentFile As File = Nothing, Optional ByVal parentFolder As FileFolder = Nothing) As File
             ' Shortcut: the given file already owns the document, either by FileId or as its
             ' direct file parent.
             If parentFile IsNot Nothing AndAlso (document.FileId = parentFile.Id OrElse (document.ParentType = NodeType.File AndAlso document.ParentId = parentFile.Id)) Then
@@ -226,7 +226,7 @@ Namespace Model
         ''' Checks in the web comment as a new version of an existing native document and links the
         ''' comment to that version.
         ''' </summary>
-        Public Shared Function CreateNativeDocumentNewVersion(ByVal provider As Providers.Provider, ByVal document As Document, ByVal webComment As Web.WebComment, ByVal comment As String, ByVal versionLogAction As Enums.DocumentVersionLogAction, ByVal actionType As Enums.ActionType) As Document
+        Public Shared Function CreateNativeDocumentNewVersion(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal document As Document, ByVal webComment As Web.WebComment, ByVal comment As String, ByVal versionLogAction As Enums.DocumentVersionLogAction, ByVal actionType As Enums.ActionType) As Document
             Dim documentVersion As DocumentVersion = DocumentVersion.Create(provider)
             documentVersion.CreatedById = provider.UserId
             documentVersion.DocumentId = document.Id
@@ -323,7 +323,7 @@ Namespace Model
             End Select
         End Function
 
-        Public Shared Function CreateDocumentFromTemplate(ByVal document As Document, ByVal address As Users.Address, ByVal emailAddress As Users.EmailAddress, ByVal phone As Users.Phone, ByVal provider As Providers.Provider, ByVal recordId As Integer, ByVal tableId As Enums.TableId, ByVal cultureName As String, ByVal userTermplate As String, ByVal copyPartsToParentFile As CopyPartsFromDocumentToParentFile) As Document
+        Public Shared Function CreateDocumentFromTemplate(ByVal document As Document, ByVal address As Users.Address, ByVal emailAddress As Users.EmailAddress, ByVal phone As Users.Phone, ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal recordId As Integer, ByVal tableId As Enums.TableId, ByVal cultureName As String, ByVal userTermplate As String, ByVal copyPartsToParentFile As CopyPartsFromDocumentToParentFile) As Document
             If provider Is Nothing Then Throw New ArgumentNullException("provider")
 
             ' For a web-service provider with a logged-in user, a check-out path under the user's
@@ -357,7 +357,7 @@ Namespace Model
             End Try
         End Function
 
-        Public Shared Function CreateDecisionDocumentFromTemplate(ByVal provider As Providers.Provider, ByVal document As Document, ByVal agendaItemId As Integer) As Document
+        Public Shared Function CreateDecisionDocumentFromTemplate(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal document As Document, ByVal agendaItemId As Integer) As Document
             If provider Is Nothing Then Throw New ArgumentNullException("provider")
 
             ' Same check-out path rule as for template creation. The path element is built without
@@ -377,7 +377,7 @@ Namespace Model
             End If
         End Function
 
-        Public Shared Function CreateDecisionDocumentFromFile(ByVal provider As Providers.Provider, ByVal homeDirectoryPathToDocument As String, ByVal document As Document, ByVal agendaItemId As Integer) As Document
+        Public Shared Function CreateDecisionDocumentFromFile(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal homeDirectoryPathToDocument As String, ByVal document As Document, ByVal agendaItemId As Integer) As Document
             If provider Is Nothing Then Throw New ArgumentNullException("provider")
 
             ' The local file's content is attached only for a logged-in user on a web-service
@@ -387,13 +387,13 @@ Namespace Model
             Return provider.Document.CreateDecisionDocumentFromFile(homeDirectoryPathToDocument, document, agendaItemId)
         End Function
 
-        Public Shared Function CreateDocumentRegistration(ByVal document As Document, ByVal provider As Providers.Provider, ByVal cultureName As String, Optional ByVal notUpdateMRU As Boolean = False) As Document
+        Public Shared Function CreateDocumentRegistration(ByVal document As Document, ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal cultureName As String, Optional ByVal notUpdateMRU As Boolean = False) As Document
             If provider Is Nothing Then Throw New ArgumentNullException("provider")
 
             CreateDocumentRegistration = provider.Document.CreateDocumentRegistration(document, cultureName, notUpdateMRU)
         End Function
 
-        Public Shared Function CreateDocumentFromTemplateReference(ByVal provider As Providers.Provider, ByVal document As Document, ByVal cultureName As String, ByVal showProgress As Action(Of String)) As Document
+        Public Shared Function CreateDocumentFromTemplateReference(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal document As Document, ByVal cultureName As String, ByVal showProgress As Action(Of String)) As Document
             If provider Is Nothing Then Throw New ArgumentNullException("provider")
 
             If document IsNot Nothing AndAlso TypeOf provider Is Providers.WebService.Provider AndAlso CType(provider, Providers.WebService.Provider).LoggedUserUsed AndAlso String.IsNullOrEmpty(document.CheckOutPath) AndAlso provider.CurrentUser IsNot Nothing Then
@@ -411,12 +411,12 @@ Namespace Model
             End If
         End Function
 
-        Public Shared Function CreateLetterMergeDocumentFromTemplate(ByVal provider As Providers.Provider, ByVal letterMailingListId As Integer, ByVal gartaNiaDocumentId As Integer, ByVal uploadDocumentPath As String, ByVal document As Document, ByVal actionType As Enums.ActionType, ByVal cultureName As String, ByVal comment As String, ByVal key As String) As Document
+        Public Shared Function CreateLetterMergeDocumentFromTemplate(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal letterMailingListId As Integer, ByVal gartaNiaDocumentId As Integer, ByVal uploadDocumentPath As String, ByVal document As Document, ByVal actionType As Enums.ActionType, ByVal cultureName As String, ByVal comment As String, ByVal key As String) As Document
             If provider Is Nothing Then Throw New ArgumentNullException("provider")
             Return provider.Document.CreateLetterMergeDocumentFromTemplate(letterMailingListId, gartaNiaDocumentId, uploadDocumentPath, document, actionType, cultureName, comment, key)
         End Function
 
-        Public Shared Function CreateTemplate(ByVal provider As Providers.Provider, ByRef document As Document, ByVal destinationFileName As String, ByVal createType As CreateDocumentType, ByVal showProgress As Action(Of String), ByVal hideProgress As Action) As Document
+        Public Shared Function CreateTemplate(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByRef document As Document, ByVal destinationFileName As String, ByVal createType As CreateDocumentType, ByVal showProgress As Action(Of String), ByVal hideProgress As Action) As Document
             If provider Is Nothing Then Throw New ArgumentNullException("provider")
 
             ' The content is uploaded first, and the returned content path is stored on the
@@ -427,7 +427,7 @@ Namespace Model
             CreateTemplate = provider.Document.CreateTemplate(document, destinationFileName, createType)
         End Function
 
-        Public Shared Sub GenerateThumbnail(ByVal provider As Providers.Provider, ByVal document As Document)
+        Public Shared Sub GenerateThumbnail(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal document As Document)
             If provider Is Nothing Then Throw New ArgumentNullException("provider")
 
             ' Only Office documents get a thumbnail. The call returns before the thumbnail exists,
@@ -444,12 +444,12 @@ Namespace Model
 
         Private Shared Sub GenerateThumbnail_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
             Dim parameters As Generic.List(Of Object) = CType(e.Argument, Generic.List(Of Object))
-            Dim provider As Providers.Provider = CType(parameters(0), Providers.Provider)
+            Dim provider As GartaNia.Fundamentals.Model.Provider = CType(parameters(0), GartaNia.Fundamentals.Model.Provider)
             Dim documentId As Integer = CInt(parameters(1))
             provider.Document.GenerateThumbnail(documentId)
         End Sub
 
-        Public Shared Function CreateDocumentCreatedInOffline(ByVal document As Document, ByVal uploadFileName As String, ByVal provider As Providers.Provider, ByVal cultureName As String, ByVal createType As CreateDocumentType, ByVal comment As String) As Document
+        Public Shared Function CreateDocumentCreatedInOffline(ByVal document As Document, ByVal uploadFileName As String, ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal cultureName As String, ByVal createType As CreateDocumentType, ByVal comment As String) As Document
             If provider Is Nothing Then Throw New ArgumentNullException("provider")
 
             If TypeOf provider Is Providers.WebService.Provider AndAlso provider.LoggedUserUsed Then document.FillDocumentContent(uploadFileName)
@@ -457,23 +457,23 @@ Namespace Model
             Return provider.Document.CreateDocumentCreatedInOffline(document, uploadFileName, cultureName, createType, comment)
         End Function
 
-        Public Shared Function LoadListFromIdList(ByVal provider As Providers.Provider, ByVal idList As String, Optional ByVal logViewContent As Boolean = False) As GartaNiaObjectList(Of Document)
+        Public Shared Function LoadListFromIdList(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal idList As String, Optional ByVal logViewContent As Boolean = False) As GartaNiaObjectList(Of Document)
             If provider Is Nothing Then Throw New ArgumentNullException("provider")
             Return provider.Document.LoadListFromIdList(idList, logViewContent)
         End Function
 
-        Public Shared Function LoadUserEntryIds(ByVal provider As Providers.Provider) As String()
+        Public Shared Function LoadUserEntryIds(ByVal provider As GartaNia.Fundamentals.Model.Provider) As String()
             If provider Is Nothing Then Throw New ArgumentNullException("provider")
             Return provider.Document.LoadUserEntryIds()
         End Function
 
         ''' <returns>0 - if does not exist; documentID - document with entryID already exist</returns>
-        Public Shared Function ExistDocumentByEntryId(ByVal provider As Providers.Provider, ByVal entryId As String) As Integer
+        Public Shared Function ExistDocumentByEntryId(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal entryId As String) As Integer
             If provider Is Nothing Then Throw New ArgumentNullException("provider")
             Return provider.Document.ExistDocumentByEntryId(entryId)
         End Function
 
-        Public Shared Function InUse(ByVal provider As Providers.Provider, ByVal documentId As Integer) As Boolean
+        Public Shared Function InUse(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal documentId As Integer) As Boolean
             ' Id 0 returns False even before the provider check, so a null provider is accepted
             ' for it. Negative ids throw.
             If documentId = 0 Then Return False
@@ -482,7 +482,7 @@ Namespace Model
             Return provider.Document.InUse(documentId)
         End Function
 
-        Public Shared Function IsTemplateUsedInFileTypes(ByVal provider As Providers.Provider, ByVal documentId As Integer) As Boolean
+        Public Shared Function IsTemplateUsedInFileTypes(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal documentId As Integer) As Boolean
             ' Ids of zero or below return False without touching the provider, which may then be
             ' Nothing.
             If documentId <= 0 Then Return False
@@ -490,13 +490,13 @@ Namespace Model
             Return provider.Document.IsTemplateUsedInFileTypes(documentId)
         End Function
 
-        Public Shared Function IsTemplateUsedInAgendaCommittee(ByVal provider As Providers.Provider, ByVal documentId As Integer) As Boolean
+        Public Shared Function IsTemplateUsedInAgendaCommittee(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal documentId As Integer) As Boolean
             If documentId <= 0 Then Return False
             If provider Is Nothing Then Throw New ArgumentNullException("provider")
             Return provider.Document.IsTemplateUsedInAgendaCommittee(documentId)
         End Function
 
-        Public Shared Function IsExternalPublished(ByVal provider As Providers.Provider, ByVal documentId As Integer) As Boolean
+        Public Shared Function IsExternalPublished(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal documentId As Integer) As Boolean
             If provider Is Nothing Then Throw New ArgumentNullException("provider")
             ' Unlike InUse, an id of 0 throws here.
             If documentId <= 0 Then Throw New ArgumentOutOfRangeException("documentId", documentId, "The parameter has the value of 0 or below")
@@ -506,7 +506,7 @@ Namespace Model
             Return ExternalPublish.ExternalPublishedElement.LoadByRecordId(provider, documentId, TableId.Document, True).Count > 0
         End Function
 
-        Public Shared Function Copy(ByVal provider As Providers.Provider, ByVal documentId As Integer, ByVal destinationId As Integer, ByVal destinationNodeType As NodeType, ByVal cultureName As String, ByVal withMerge As Boolean, Optional ByVal sourcePath As String = "", Optional ByVal newName As String = "", Optional ByVal setOffline As Boolean = True, Optional ByVal convertToPdf As Boolean = False, Optional ByVal emailGroupType As EmailGroupType = EmailGroupType.Undefined) As Integer
+        Public Shared Function Copy(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal documentId As Integer, ByVal destinationId As Integer, ByVal destinationNodeType As NodeType, ByVal cultureName As String, ByVal withMerge As Boolean, Optional ByVal sourcePath As String = "", Optional ByVal newName As String = "", Optional ByVal setOffline As Boolean = True, Optional ByVal convertToPdf As Boolean = False, Optional ByVal emailGroupType As EmailGroupType = EmailGroupType.Undefined) As Integer
             If provider Is Nothing Then Throw New ArgumentNullException("provider")
 
             Try
@@ -526,13 +526,13 @@ Namespace Model
             End Try
         End Function
 
-        Public Shared Function CopyTemplate(ByVal provider As Providers.Provider, ByVal documentId As Integer, ByVal destinationId As Integer, ByVal destinationNodeType As NodeType, ByVal newName As String) As Integer
+        Public Shared Function CopyTemplate(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal documentId As Integer, ByVal destinationId As Integer, ByVal destinationNodeType As NodeType, ByVal newName As String) As Integer
             If provider Is Nothing Then Throw New ArgumentNullException("provider")
 
             Return provider.Document.CopyTemplate(documentId, destinationId, destinationNodeType, newName)
         End Function
 
-        Public Shared Function ExistsInDocumentStore(ByVal provider As Providers.Provider, ByVal documentId As Integer) As Boolean
+        Public Shared Function ExistsInDocumentStore(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal documentId As Integer) As Boolean
             If provider Is Nothing Then Throw New ArgumentNullException("provider")
 
             ' Only id 0 is short-circuited. Negative ids still go to the provider.
@@ -543,7 +543,7 @@ Namespace Model
             End If
         End Function
 
-        Public Shared Function ExistsInDocumentStore(ByVal provider As Providers.Provider, ByVal documentStoreId As Integer, ByVal url As String) As Boolean
+        Public Shared Function ExistsInDocumentStore(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal documentStoreId As Integer, ByVal url As String) As Boolean
             If provider Is Nothing Then Throw New ArgumentNullException("provider")
 
             ' In Visual Basic, comparing Nothing to "" is True, so a null url also returns False
@@ -561,7 +561,7 @@ Namespace Model
         ''' Parent id 0 and the Unknown node type are passed to the server as they are when no
         ''' restore target is given.
         ''' </summary>
-        Public Shared Function RestoreDocument(ByVal provider As Providers.Provider, ByVal documentId As Integer, Optional ByVal parentId As Integer = 0, Optional ByVal parentType As Enums.NodeType = NodeType.Unknown) As Boolean
+        Public Shared Function RestoreDocument(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal documentId As Integer, Optional ByVal parentId As Integer = 0, Optional ByVal parentType As Enums.NodeType = NodeType.Unknown) As Boolean
             If provider Is Nothing Then Throw New ArgumentNullException("provider")
 
             Return provider.Document.RestoreDocument(documentId, parentId, parentType)

@@ -29,7 +29,7 @@ Namespace Model
         ''' Nothing provider is rejected at once, because the lazy getters and Save all call through
         ''' it later.
         ''' </summary>
-        Public Overloads Shared Function Create(ByVal provider As Providers.Provider) As File
+        Public Overloads Shared Function Create(ByVal provider As GartaNia.Fundamentals.Model.Provider) As File
             If (provider Is Nothing) Then
                 Throw New ArgumentNullException("provider")
             Else
@@ -1107,7 +1107,7 @@ Namespace Model
         ''' Friend, so only this assembly constructs directly. The provider goes to GartaNiaObject,
         ''' whose Provider property every lazy getter and Save uses.
         ''' </summary>
-        Friend Sub New(ByVal provider As Providers.Provider)
+        Friend Sub New(ByVal provider As GartaNia.Fundamentals.Model.Provider)
             MyBase.New(provider)
         End Sub
 #Region "XML"
@@ -1535,7 +1535,7 @@ Namespace Model
         ''' ArgumentException is thrown. Unlike the other reader, it also restores parts, taxonomy,
         ''' conversations, automaticDiscardingConflict and hasSubFiles.
         ''' </summary>
-        Public Overloads Shared Function FromXml(ByVal provider As Providers.Provider, ByVal currentElement As XmlElement) As GartaNia.Fundamentals.Model.File
+        Public Overloads Shared Function FromXml(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal currentElement As XmlElement) As GartaNia.Fundamentals.Model.File
             If currentElement.Name <> GetType(GartaNia.Fundamentals.Model.File).Name Then
                 Throw New ArgumentException(String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", GetType(GartaNia.Fundamentals.Model.File).Name, currentElement.Name))
             Else
@@ -1718,7 +1718,7 @@ Namespace Model
         ''' <summary>
         ''' Only version "1.0" is known. Any other version string throws NotImplementedException.
         ''' </summary>
-        Public Overloads Shared Function FromUserFriendlyXml(ByVal provider As Providers.Provider, ByVal currentElement As XmlElement, ByVal version As String) As GartaNia.Fundamentals.Model.File
+        Public Overloads Shared Function FromUserFriendlyXml(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal currentElement As XmlElement, ByVal version As String) As GartaNia.Fundamentals.Model.File
             Select Case version
                 Case "1.0"
                     Return FromUserFriendlyXmlVersion1_0(provider, currentElement)
@@ -1730,7 +1730,7 @@ Namespace Model
         ''' Version 1.0 uses the same reader as FromXml(provider, element), so the element must be
         ''' named File.
         ''' </summary>
-        Protected Overloads Shared Function FromUserFriendlyXmlVersion1_0(ByVal provider As Providers.Provider, ByVal currentElement As XmlElement) As GartaNia.Fundamentals.Model.File
+        Protected Overloads Shared Function FromUserFriendlyXmlVersion1_0(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal currentElement As XmlElement) As GartaNia.Fundamentals.Model.File
             Return FromXml(provider, currentElement)
         End Function
 #End Region
@@ -1739,7 +1739,7 @@ Namespace Model
         ''' <summary>
         ''' Porting from 1.0
         ''' </summary>
-        Public Overloads Shared Function LoadById(ByVal provider As Providers.Provider, ByVal id As Integer, Optional ByVal isLoadParts As Boolean = False, Optional ByVal logAction As Boolean = False, Optional ByVal loadSubjects As Boolean = True, Optional ByVal loadAccounts As Boolean = True, Optional ByVal loadPartsContactData As Boolean = False, Optional loadConversations As Boolean = False) As GartaNia.Fundamentals.Model.File
+        Public Overloads Shared Function LoadById(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal id As Integer, Optional ByVal isLoadParts As Boolean = False, Optional ByVal logAction As Boolean = False, Optional ByVal loadSubjects As Boolean = True, Optional ByVal loadAccounts As Boolean = True, Optional ByVal loadPartsContactData As Boolean = False, Optional loadConversations As Boolean = False) As GartaNia.Fundamentals.Model.File
             ' An id of 0 returns Nothing before the provider is checked, so a Nothing provider is
             ' an error only for non-zero ids. Negative ids throw ArgumentOutOfRangeException.
             If id = 0 Then
@@ -1790,7 +1790,7 @@ Namespace Model
         ''' <param name="query"></param>
         ''' <returns></returns>
         ''' <remarks></remarks>
-        Public Overloads Shared Function LoadByPartOfNumber(ByVal provider As Providers.Provider, query As String) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.File)
+        Public Overloads Shared Function LoadByPartOfNumber(ByVal provider As GartaNia.Fundamentals.Model.Provider, query As String) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.File)
             If provider Is Nothing Then
                 Throw New ArgumentNullException("provider")
             End If
@@ -1806,7 +1806,7 @@ Namespace Model
         ''' <param name="number"></param>
         ''' <returns></returns>
         ''' <remarks></remarks>
-        Public Overloads Shared Function LoadFilesByNumber(ByVal provider As Providers.Provider, number As String, ByRef isExists As Boolean) As File
+        Public Overloads Shared Function LoadFilesByNumber(ByVal provider As GartaNia.Fundamentals.Model.Provider, number As String, ByRef isExists As Boolean) As File
             ' isExists is filled in by the provider, so pass a variable; with a literal the value
             ' is lost.
             If provider Is Nothing Then
@@ -1824,7 +1824,7 @@ Namespace Model
         ''' <param name="number"></param>
         ''' <returns></returns>
         ''' <remarks></remarks>
-        Public Overloads Shared Function LoadFileByNumberNoPermission(ByVal provider As Providers.Provider, number As String) As File
+        Public Overloads Shared Function LoadFileByNumberNoPermission(ByVal provider As GartaNia.Fundamentals.Model.Provider, number As String) As File
             If provider Is Nothing Then
                 Throw New ArgumentNullException("provider")
             Else
@@ -1837,7 +1837,7 @@ Namespace Model
         ''' <param name="fieldValue"></param>
         ''' <returns></returns>
         ''' <remarks></remarks>
-        Public Overloads Shared Function LoadByMetaformField(ByVal provider As Providers.Provider, fieldName As String, fieldValue As String) As File
+        Public Overloads Shared Function LoadByMetaformField(ByVal provider As GartaNia.Fundamentals.Model.Provider, fieldName As String, fieldValue As String) As File
             If provider Is Nothing Then
                 Throw New ArgumentNullException("provider")
             Else
@@ -1848,7 +1848,7 @@ Namespace Model
         ''' <param name="provider"></param>
         ''' <param name="id"></param>
         ''' <returns></returns>
-        Public Shared Function LoadNodeById(ByVal provider As Providers.Provider, ByVal id As Integer) As Nodes.File
+        Public Shared Function LoadNodeById(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal id As Integer) As Nodes.File
             ' Any id of 0 or below returns Nothing before the provider is looked at.
             If id <= 0 Then
                 Return Nothing
@@ -1868,7 +1868,7 @@ Namespace Model
 
         ''' <param name="provider"></param>
         ''' <param name="numberOfFiles"></param>
-        Public Shared Function LoadMyOpenFiles(ByVal provider As Providers.Provider, Optional ByVal numberOfFiles As Integer = -1) As GartaNiaObjectList(Of Nodes.NodeBase)
+        Public Shared Function LoadMyOpenFiles(ByVal provider As GartaNia.Fundamentals.Model.Provider, Optional ByVal numberOfFiles As Integer = -1) As GartaNiaObjectList(Of Nodes.NodeBase)
             If provider Is Nothing Then
                 Throw New ArgumentNullException("provider")
             Else
@@ -1878,14 +1878,14 @@ Namespace Model
 
         ''' <param name="provider"></param>
         ''' <param name="numberOfFiles"></param>
-        Public Overloads Shared Function LoadDepartmentFiles(ByVal provider As Providers.Provider, Optional ByVal numberOfFiles As Integer = -1) As GartaNiaObjectList(Of Nodes.NodeBase)
+        Public Overloads Shared Function LoadDepartmentFiles(ByVal provider As GartaNia.Fundamentals.Model.Provider, Optional ByVal numberOfFiles As Integer = -1) As GartaNiaObjectList(Of Nodes.NodeBase)
             If provider Is Nothing Then
                 Throw New ArgumentNullException("provider")
             Else
                 Return provider.File.LoadDepartmentFiles(numberOfFiles)
             End If
         End Function
-        Public Overloads Shared Function LoadOthersOpenFiles(ByVal provider As Providers.Provider) As GartaNiaObjectList(Of Nodes.NodeBase)
+        Public Overloads Shared Function LoadOthersOpenFiles(ByVal provider As GartaNia.Fundamentals.Model.Provider) As GartaNiaObjectList(Of Nodes.NodeBase)
             If provider Is Nothing Then
                 Throw New ArgumentNullException("provider")
             Else
@@ -1894,7 +1894,7 @@ Namespace Model
         End Function
         ''' <param name="provider"></param>
         ''' <param name="groupId"></param>
-        Public Overloads Shared Function LoadFilesByOrganizationalUnit(ByVal provider As Providers.Provider, ByVal groupId As Integer) As GartaNiaObjectList(Of Nodes.NodeBase)
+        Public Overloads Shared Function LoadFilesByOrganizationalUnit(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal groupId As Integer) As GartaNiaObjectList(Of Nodes.NodeBase)
             If provider Is Nothing Then
                 Throw New ArgumentNullException("provider")
             Else
@@ -1904,7 +1904,7 @@ Namespace Model
 
         ''' <param name="provider"></param>
         ''' <param name="fileId"></param>
-        Public Overloads Shared Function GetSortingOrder(ByVal provider As Providers.Provider, ByVal fileId As Integer) As System.ComponentModel.ListSortDirection
+        Public Overloads Shared Function GetSortingOrder(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal fileId As Integer) As System.ComponentModel.ListSortDirection
             If provider Is Nothing Then
                 Throw New ArgumentNullException("provider")
             Else
@@ -1914,7 +1914,7 @@ Namespace Model
         ''' <param name="provider"></param>
         ''' <param name="parentId"></param>
         ''' <param name="parentType"></param>
-        Public Overloads Shared Function GetFileCountByParent(ByVal provider As Providers.Provider, ByVal parentId As Integer, ByVal parentType As Enums.NodeType) As Integer
+        Public Overloads Shared Function GetFileCountByParent(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal parentId As Integer, ByVal parentType As Enums.NodeType) As Integer
             ' A Nothing provider raises ArgumentException here, not ArgumentNullException, so a
             ' handler for ArgumentNullException alone does not catch it.
             If provider Is Nothing Then
@@ -1932,7 +1932,7 @@ Namespace Model
         ''' <param name="partTableId"></param>
         ''' <returns></returns>
         ''' <remarks></remarks>
-        Public Overloads Shared Function LoadByPartId(ByVal provider As Providers.Provider, ByVal partId As Integer, ByVal partTableId As Enums.TableId, fieldId As Integer) As GartaNiaObjectList(Of File)
+        Public Overloads Shared Function LoadByPartId(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal partId As Integer, ByVal partTableId As Enums.TableId, fieldId As Integer) As GartaNiaObjectList(Of File)
             ' Same as GetFileCountByParent: a Nothing provider raises ArgumentException, not
             ' ArgumentNullException.
             If provider Is Nothing Then
@@ -1953,7 +1953,7 @@ Namespace Model
         ''' <param name="fileId"></param>
         ''' <returns></returns>
         ''' <remarks></remarks>
-        Public Overloads Shared Function CreateLinkToDNO(ByVal provider As Providers.Provider, fileId As Integer, action As Enums.TypeDNOShortcutAction, Optional ByVal shortcutId As Integer = 0) As String
+        Public Overloads Shared Function CreateLinkToDNO(ByVal provider As GartaNia.Fundamentals.Model.Provider, fileId As Integer, action As Enums.TypeDNOShortcutAction, Optional ByVal shortcutId As Integer = 0) As String
             If provider Is Nothing Then
                 Throw New ArgumentNullException("provider")
             Else
@@ -1969,7 +1969,7 @@ Namespace Model
         ''' <param name="action"></param>
         ''' <returns></returns>
         ''' <remarks></remarks>
-        Public Overloads Shared Function CreateLinkToDNO(ByVal provider As Providers.Provider, file As File, action As Enums.TypeDNOShortcutAction) As String
+        Public Overloads Shared Function CreateLinkToDNO(ByVal provider As GartaNia.Fundamentals.Model.Provider, file As File, action As Enums.TypeDNOShortcutAction) As String
 
             If provider Is Nothing Then
                 Throw New ArgumentNullException("provider")
@@ -2029,7 +2029,7 @@ Namespace Model
         ''' <param name="provider"></param>
         ''' <param name="userId"></param>
         ''' <param name="recordId"></param>
-        Public Overloads Shared Sub UpdateMRU(ByVal provider As Providers.Provider, ByVal userId As Integer, ByVal recordId As Integer)
+        Public Overloads Shared Sub UpdateMRU(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal userId As Integer, ByVal recordId As Integer)
             If provider Is Nothing Then
                 Throw New ArgumentNullException("provider")
             Else
@@ -2078,7 +2078,7 @@ Namespace Model
         ''' <param name="fileId"></param>
         ''' <returns></returns>
         ''' <remarks></remarks>
-        Public Overloads Shared Function Delete(provider As Providers.Provider, ByVal fileId As Integer, Optional logActionType As Log.LogEntry.ActionType = Log.LogEntry.ActionType.Delete) As Boolean
+        Public Overloads Shared Function Delete(provider As GartaNia.Fundamentals.Model.Provider, ByVal fileId As Integer, Optional logActionType As Log.LogEntry.ActionType = Log.LogEntry.ActionType.Delete) As Boolean
 
             If provider Is Nothing Then
                 Throw New ArgumentNullException("provider")
@@ -2140,7 +2140,7 @@ Namespace Model
         ''' <param name="fileId"></param>
         ''' <returns></returns>
         ''' <remarks></remarks>
-        Public Overloads Shared Function InUse(ByVal provider As Providers.Provider, fileId As Integer) As Boolean
+        Public Overloads Shared Function InUse(ByVal provider As GartaNia.Fundamentals.Model.Provider, fileId As Integer) As Boolean
             ' A fileId of 0 returns False before the provider is checked. Negative ids throw
             ' ArgumentOutOfRangeException.
             If (fileId = 0) Then
@@ -2154,7 +2154,7 @@ Namespace Model
                 Throw New ArgumentOutOfRangeException("fileId", fileId, "The parameter has the value of 0 or below")
 
             End If
-            Dim sideProvider As GartaNia.Fundamentals.Model.Providers.Provider = Nothing
+            Dim sideProvider As GartaNia.Fundamentals.Model.Provider = Nothing
             ' With the web-service provider the query runs on a clone, which is disposed
             ' afterwards. Other providers are called directly.
             If TypeOf provider Is GartaNia.Fundamentals.Model.Providers.WebService.Provider Then
@@ -2174,7 +2174,7 @@ Namespace Model
             Return isInUse
         End Function
 
-        Public Overloads Shared Function IsChild(ByVal provider As GartaNia.Fundamentals.Model.Providers.Provider, ByVal parentId As Integer, ByVal childId As Integer) As Boolean
+        Public Overloads Shared Function IsChild(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal parentId As Integer, ByVal childId As Integer) As Boolean
             ' An id of 0 on either side returns False before any other check. Negative ids throw
             ' ArgumentOutOfRangeException.
             If (parentId = 0 OrElse childId = 0) Then
@@ -2233,7 +2233,7 @@ Namespace Model
         ''' <param name="fileId"></param>
         ''' <returns></returns>
         ''' <remarks></remarks>
-        Public Overloads Shared Function IsExists(provider As Providers.Provider, ByVal fileId As Integer) As Boolean
+        Public Overloads Shared Function IsExists(provider As GartaNia.Fundamentals.Model.Provider, ByVal fileId As Integer) As Boolean
             If provider Is Nothing Then
                 Throw New ArgumentNullException("provider")
             End If
@@ -2252,7 +2252,7 @@ Namespace Model
         ''' <param name="idListString">Список идентификаторов элементов через символ ";"(Именно так возвращается из DataGrid-а)</param>
         ''' <returns></returns>
         ''' <remarks></remarks>
-        Public Overloads Shared Function IsExistsMultiple(provider As Providers.Provider, ByVal idListString As String) As Boolean
+        Public Overloads Shared Function IsExistsMultiple(provider As GartaNia.Fundamentals.Model.Provider, ByVal idListString As String) As Boolean
             ' An empty list counts as all existing and returns True before the provider is
             ' checked.
             If String.IsNullOrEmpty(idListString) Then
@@ -2964,7 +2964,7 @@ Namespace Model
             End If
         End Function
 
-        Public Overloads Shared Function ChangeChildrenByFileTypeFolderStruct(ByVal provider As Providers.Provider, fileRolloutHistory As GartaNia.Fundamentals.Model.DocumentsAndFiles.FileRolloutHistory, ByVal countExecuteByOneBatch As Integer) As GartaNia.Fundamentals.Model.DocumentsAndFiles.FileRolloutResult
+        Public Overloads Shared Function ChangeChildrenByFileTypeFolderStruct(ByVal provider As GartaNia.Fundamentals.Model.Provider, fileRolloutHistory As GartaNia.Fundamentals.Model.DocumentsAndFiles.FileRolloutHistory, ByVal countExecuteByOneBatch As Integer) As GartaNia.Fundamentals.Model.DocumentsAndFiles.FileRolloutResult
             ' A Nothing history returns Nothing before the provider is checked.
             If (fileRolloutHistory Is Nothing) Then
                 Return Nothing
@@ -3153,7 +3153,7 @@ Namespace Model
         ''' requested kind is loaded by id, or the default form of that kind when none is attached.
         ''' customFields is then filled from whichever form was chosen.
         ''' </summary>
-        Public Overloads Shared Function GetCaseMetaFormByDesignAndType(ByVal provider As Providers.Provider, ByVal metaFormId As Integer, ByVal formKind As Enums.Designer.FormKind, ByRef customFields As GartaNiaDictionary(Of String, Model.MetaForms.Field)) As Model.MetaForms.Form
+        Public Overloads Shared Function GetCaseMetaFormByDesignAndType(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal metaFormId As Integer, ByVal formKind As Enums.Designer.FormKind, ByRef customFields As GartaNiaDictionary(Of String, Model.MetaForms.Field)) As Model.MetaForms.Form
 
             Dim metaFormByTypeAndFormKind As Model.MetaForms.Form = Nothing
             metaFormByTypeAndFormKind = Model.MetaForms.Form.LoadById(provider, metaFormId)
@@ -3178,7 +3178,7 @@ Namespace Model
         ''' <param name="extraCustomData">1. Пустое значение</param>
         ''' <param name="formKind"></param>
         ''' <remarks></remarks>
-        Public Overloads Shared Sub CreateCustomDataAndParts(ByVal provider As Providers.Provider, ByRef file As GartaNia.Fundamentals.Model.File, ByVal extraCustomData As String, formKind As Enums.Designer.FormKind)
+        Public Overloads Shared Sub CreateCustomDataAndParts(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByRef file As GartaNia.Fundamentals.Model.File, ByVal extraCustomData As String, formKind As Enums.Designer.FormKind)
             ' Builds the new file's custom data from the default values of the form's controls and
             ' adds default parts. file.FileType must load, since its DesignId picks the form.
             ' Values are written under the lower-cased alias, while customFields is looked up with
@@ -3475,7 +3475,7 @@ Namespace Model
         ''' </summary>
         ''' <param name="file">Файл для добавления в него данных. Изменено это значение. ПОЭТОМУ ССЫЛКА</param>
         ''' <remarks></remarks>
-        Public Overloads Shared Sub CreateCustomDataAndParts(ByVal provider As Providers.Provider, formKind As Enums.Designer.FormKind, ByRef file As GartaNia.Fundamentals.Model.File)
+        Public Overloads Shared Sub CreateCustomDataAndParts(ByVal provider As GartaNia.Fundamentals.Model.Provider, formKind As Enums.Designer.FormKind, ByRef file As GartaNia.Fundamentals.Model.File)
             CreateCustomDataAndParts(provider, file, String.Empty, formKind)
         End Sub
 
@@ -3486,7 +3486,7 @@ Namespace Model
             Return Provider.File.SaveStatus(Id, newStatus, callerSource)
 
         End Function
-        Public Overloads Shared Function SaveStatus(ByVal provider As GartaNia.Fundamentals.Model.Providers.Provider, fileIds As String, ByVal newStatusId As Integer, Optional ByVal callerSource As Enums.CallerSource = Enums.CallerSource.General) As GartaNiaDictionary(Of Integer, String)
+        Public Overloads Shared Function SaveStatus(ByVal provider As GartaNia.Fundamentals.Model.Provider, fileIds As String, ByVal newStatusId As Integer, Optional ByVal callerSource As Enums.CallerSource = Enums.CallerSource.General) As GartaNiaDictionary(Of Integer, String)
             If provider Is Nothing Then
                 Throw New ArgumentNullException("provider")
 
@@ -3505,7 +3505,7 @@ Namespace Model
         ''' <param name="parentType"></param>
         ''' <returns></returns>
         ''' <remarks></remarks>
-        Public Overloads Shared Function TryFindFileByName(provider As Providers.Provider, ByVal parentId As Integer, ByVal parentType As Enums.NodeType, ByVal name As String) As Model.File
+        Public Overloads Shared Function TryFindFileByName(provider As GartaNia.Fundamentals.Model.Provider, ByVal parentId As Integer, ByVal parentType As Enums.NodeType, ByVal name As String) As Model.File
             If provider Is Nothing Then
                 Throw New ArgumentNullException("provider")
             End If
@@ -3513,7 +3513,7 @@ Namespace Model
             Return provider.File.TryFindFileByName(parentId, parentType, name)
         End Function
 
-        Public Overloads Shared Function RestoreFromAutomaticDiscardingRecycleBin(ByVal provider As Providers.Provider, ByVal fileId As Integer, Optional ByVal parentId As Integer = 0, Optional ByVal parentType As Enums.NodeType = Enums.NodeType.Root) As Boolean
+        Public Overloads Shared Function RestoreFromAutomaticDiscardingRecycleBin(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal fileId As Integer, Optional ByVal parentId As Integer = 0, Optional ByVal parentType As Enums.NodeType = Enums.NodeType.Root) As Boolean
             '  move a record from automatic recycle bin to general archive
             If provider Is Nothing Then
 
@@ -3522,7 +3522,7 @@ Namespace Model
             Return provider.File.RestoreFromAutomaticDiscardingRecycleBin(fileId, parentId, parentType)
         End Function
 
-        Public Shared Sub UpdateJournalDate(provider As Providers.Provider, ByVal fileId As Integer)
+        Public Shared Sub UpdateJournalDate(provider As GartaNia.Fundamentals.Model.Provider, ByVal fileId As Integer)
             If provider Is Nothing Then
 
                 Throw New ArgumentNullException("provider")
@@ -3531,7 +3531,7 @@ Namespace Model
             End If
         End Sub
 
-        Public Shared Sub UpdateIdentityFromPart(ByVal provider As GartaNia.Fundamentals.Model.Providers.Provider, ByVal fileId As Integer, ByVal part As GartaNia.Fundamentals.Model.Part.Part)
+        Public Shared Sub UpdateIdentityFromPart(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal fileId As Integer, ByVal part As GartaNia.Fundamentals.Model.Part.Part)
             ' Only a Lead part from the company or journal table changes the file. A company sets
             ' a CVR identity from its CVR, and a journal contact sets a CPR identity. A Nothing
             ' provider or a fileId of 0 does nothing; part must not be Nothing.
@@ -3564,7 +3564,7 @@ Namespace Model
                 End If
             End If
         End Sub
-        Public Overloads Shared Function LoadByIdentity(ByVal provider As Providers.Provider, ByVal identity As String) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.File)
+        Public Overloads Shared Function LoadByIdentity(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal identity As String) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.File)
             ' provider must not be Nothing.
             Return provider.File.LoadByIdentity(identity)
 
@@ -3687,7 +3687,7 @@ Namespace Model
         ''' <summary>
         ''' Получение Дела по паре аргументов: SynchronizeSource И Id
         ''' </summary>
-        Public Overloads Shared Function LoadBySynchronizeSourceAndId(provider As Providers.Provider, synchronizeSource As Integer, ByVal synchronizeId As String, Optional logViewProperties As Boolean = True) As File
+        Public Overloads Shared Function LoadBySynchronizeSourceAndId(provider As GartaNia.Fundamentals.Model.Provider, synchronizeSource As Integer, ByVal synchronizeId As String, Optional logViewProperties As Boolean = True) As File
             If (provider Is Nothing) Then
                 Throw New ArgumentNullException("provider")
             Else

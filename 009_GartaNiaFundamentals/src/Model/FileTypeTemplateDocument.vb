@@ -9,7 +9,7 @@ Namespace Model
     ''' FileTypeId 0 means "no file type". ToXml omits it, and FromXml leaves it at 0 when the
     ''' attribute is absent.
     ''' </summary>
-    Friend Sub New(ByVal provider As Fundamentals.Provider)
+    Friend Sub New(ByVal provider As GartaNia.Fundamentals.Model.Provider)
       MyBase.New(provider)
       FileTypeId = 0
     End Sub

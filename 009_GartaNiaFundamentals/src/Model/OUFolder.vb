@@ -301,7 +301,7 @@ Public Class OUFolder
         Return currentElement
     End Function
 
-    Public Shared Function FromXml(ByVal provider As Fundamentals.Model.Providers.Provider, ByVal currentElement As XmlElement) As OUFolder
+    Public Shared Function FromXml(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal currentElement As XmlElement) As OUFolder
         If currentElement.Name <> GetType(OUFolder).Name Then
             Throw New ArgumentException($"The tag name of the current element in the XML is not correct. Expected: {GetType(OUFolder).Name}. Was {currentElement.Name}.")
         End If

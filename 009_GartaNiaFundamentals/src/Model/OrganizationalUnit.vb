@@ -492,7 +492,7 @@ Public Class OrganizationalUnit : Inherits GartaNiaObject : Implements IEditable
     ''' Executes a search in the OrganizationalUnit.Name, OrganizationalUnit.Description fields
     ''' for the passed in searchString.
     ''' </summary>
-    ''' <param name="provider">The current GartaNia.Fundamentals.Provider object</param>
+    ''' <param name="provider">The current GartaNia.Fundamentals.Model.Provider object</param>
     ''' <param name="searchString">A string to search for.</param>
     ''' <returns>A GartaNiaObjectList of OrganizationalUnit objects, empty list possible.</returns>
     ''' <remarks>
@@ -508,7 +508,7 @@ Public Class OrganizationalUnit : Inherits GartaNiaObject : Implements IEditable
     ''' <summary>
     ''' Checks the name uniqueness in the level of the Organizational unit tree hierarchy sorrounding the organizationUnitId parameter.
     ''' </summary>
-    ''' <param name="provider">The current GartaNia.Fundamentals.Provider object</param>
+    ''' <param name="provider">The current GartaNia.Fundamentals.Model.Provider object</param>
     ''' <param name="organizationalUnitId">The ID of the current OrganizationalUnit object. Chose 0 if it's a new object.</param>
     ''' <param name="parentId">The ID of the parent node of the current object. Needeed to check in the current level.</param>
     ''' <param name="nodeType">The type of the current object.</param>
@@ -540,7 +540,7 @@ Public Class OrganizationalUnit : Inherits GartaNiaObject : Implements IEditable
     ''' <summary>
     ''' Checks the name uniqueness in the level of the Organizational unit tree hierarchy sorrounding the organizationUnitId parameter.
     ''' </summary>
-    ''' <param name="provider">The current GartaNia.Fundamentals.Provider object</param>
+    ''' <param name="provider">The current GartaNia.Fundamentals.Model.Provider object</param>
     ''' <param name="organizationalUnitId">The ID of the current OrganizationalUnit object. Chose 0 if it's a new object.</param>
     ''' <param name="parentId">The ID of the parent node of the current object. Needeed to check in the current level.</param>
     ''' <param name="nodeType">The type of the current object.</param>
@@ -623,7 +623,7 @@ Public Class OrganizationalUnit : Inherits GartaNiaObject : Implements IEditable
     ''' <summary>
     ''' Loads the object from the database
     ''' </summary>
-    ''' <param name="provider">The current GartaNia.Fundamentals.Provider object</param>
+    ''' <param name="provider">The current GartaNia.Fundamentals.Model.Provider object</param>
     ''' <param name="OrganizationalUnitId">The ID of the OrganizationalUnit object to load</param>
     ''' <returns>A OrganizationalUnit object based on the data loaded from the database, Nothing possible!</returns>
     ''' <remarks>
@@ -643,7 +643,7 @@ Public Class OrganizationalUnit : Inherits GartaNiaObject : Implements IEditable
     ''' <summary>
     ''' Loads the root OrganizationalUnit object from the database.
     ''' </summary>
-    ''' <param name="provider">The current GartaNia.Fundamentals.Provider object</param>
+    ''' <param name="provider">The current GartaNia.Fundamentals.Model.Provider object</param>
     ''' <returns>A OrganizationalUnit object based on the data loaded from the database, Nothing possible!</returns>
     ''' <remarks>
     ''' The root OrganizationalUnit always has an ID of 1.

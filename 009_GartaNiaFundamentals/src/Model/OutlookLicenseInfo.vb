@@ -53,7 +53,7 @@ Public Class OutlookLicenseInfo
         End Set
     End Property
 
-    Public Overloads Shared Function FromXml(ByVal provider As GartaNia.Fundamentals.Model.Providers.Provider, ByVal currentElement As XmlElement) As OutlookLicenseInfo
+    Public Overloads Shared Function FromXml(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal currentElement As XmlElement) As OutlookLicenseInfo
         If currentElement.Name <> GetType(OutlookLicenseInfo).Name Then Throw New ArgumentException(String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.",
                                                                                                                   GetType(OutlookLicenseInfo).Name,
                                                                                                                   currentElement.Name))

@@ -18,7 +18,7 @@ Public Class TagResolver
     ''' <summary>
     ''' This overwrites the Provider on the extractor that was passed in.
     ''' </summary>
-    Public Sub New(provider As Providers.Provider, fieldExtractor As FieldExtractor)
+    Public Sub New(provider As GartaNia.Fundamentals.Model.Provider, fieldExtractor As FieldExtractor)
         Me._FieldExtractor = fieldExtractor
         Me._FieldExtractor.Provider = provider
     End Sub

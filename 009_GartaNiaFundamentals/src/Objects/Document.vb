@@ -633,7 +633,7 @@ Namespace Objects
   ''' FromXml.
   ''' </summary>
   Public Class DocumentList
-    Inherits GartaNia.Fundamentals.Objects.BindingListBase(Of GartaNia.Fundamentals.Objects.Document)
+    Inherits Objects.BindingListBase(Of GartaNia.Fundamentals.Objects.Document)
 
     Public Sub New()
       MyBase.New()

@@ -108,7 +108,7 @@ Namespace Objects
   ''' FromXml.
   ''' </summary>
   Public Class DocumentIndexList
-    Inherits GartaNia.Fundamentals.Objects.BindingListBase(Of GartaNia.Fundamentals.Objects.DocumentIndex)
+    Inherits Objects.BindingListBase(Of GartaNia.Fundamentals.Objects.DocumentIndex)
 
     Public Sub New()
       MyBase.New()

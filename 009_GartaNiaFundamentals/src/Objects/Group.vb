@@ -199,7 +199,7 @@ Namespace Objects
     End Class
 
     Public Class GroupArrayList
-        Inherits Core.Collections.BindingListBase(Of Group)
+        Inherits Objects.BindingListBase(Of Group)
 
         Public Sub New()
             MyBase.New()
@@ -213,7 +213,7 @@ Namespace Objects
     End Class
 
     Public Class GroupByUserId
-        Inherits Core.Collections.BindingListBase(Of Objects.Group)
+        Inherits Objects.BindingListBase(Of Objects.Group)
 
         Public Sub New()
             MyBase.New()

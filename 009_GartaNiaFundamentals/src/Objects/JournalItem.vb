@@ -104,7 +104,7 @@ Namespace Objects
     End Class
 
     Public Class JournalItemList
-        Inherits Core.Collections.BindingListBase(Of JournalItem)
+        Inherits Objects.BindingListBase(Of JournalItem)
 
         Public Sub New()
             MyBase.New()
@@ -153,7 +153,7 @@ Namespace Objects
 
     End Class
     Public Class JournalItemSelectionList
-        Inherits Core.Collections.BindingListBase(Of JournalItemSelection)
+        Inherits Objects.BindingListBase(Of JournalItemSelection)
 
         Public Sub New()
             MyBase.New()

@@ -17,7 +17,7 @@ Namespace Model.Designer
 			RaiseEvent UpdatePropertyNeeded(Me, temp)
 		End Sub
 #Region "New"
-		Friend Sub New(ByVal provider As Providers.Provider)
+		Friend Sub New(ByVal provider As GartaNia.Fundamentals.Model.Provider)
 			MyBase.New(provider)
 			Me.IsMirrorField = False
 			If String.IsNullOrEmpty(Me._DebugGuid) Then Me._DebugGuid = Guid.NewGuid.ToString
@@ -48,7 +48,7 @@ Namespace Model.Designer
 #End Region
 
 #Region "BaseField To/From Xml"
-		Protected Shared Sub BaseFromXml(ByVal provider As Providers.Provider, ByVal currentElement As System.Xml.XmlElement, ByVal xamlControl As XamlControl)
+		Protected Shared Sub BaseFromXml(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal currentElement As System.Xml.XmlElement, ByVal xamlControl As XamlControl)
 			xamlControl.BaseFieldAlias = GetString(currentElement, "baseFieldAlias")
 			xamlControl.BuiltInField = CType(GetInteger(currentElement, "builtInField"), BuiltInField)
 			xamlControl.DisplayRowCount = GetInteger(currentElement, "displayRowCount")
@@ -154,7 +154,7 @@ Namespace Model.Designer
 #End Region
 
 #Region "FromXml / ToXml"
-		Public Shared Function FromXml(ByVal provider As Providers.Provider, ByVal currentElement As System.Xml.XmlElement) As XamlControl
+		Public Shared Function FromXml(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal currentElement As System.Xml.XmlElement) As XamlControl
 			Dim result As XamlControl
 			Select Case currentElement.Name
 				Case GetType(BuiltInControl).Name
@@ -247,7 +247,7 @@ Namespace Model.Designer
 			Return result
 		End Function
 
-		Public Shared Function FromXml(ByVal provider As Providers.Provider, ByVal parentElement As System.Xml.XmlElement, ByVal name As String) As XamlControl
+		Public Shared Function FromXml(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal parentElement As System.Xml.XmlElement, ByVal name As String) As XamlControl
 			If parentElement.HasChildNodes Then
 				For Each currentNode As System.Xml.XmlNode In parentElement.ChildNodes
 					If currentNode.Name = name Then
@@ -697,7 +697,7 @@ Namespace Model.Designer
 
 		Public MustOverride ReadOnly Property TagName() As String
 
-		Private Shared Function GetXamlControl(ByVal provider As Providers.Provider, ByVal xml As System.Xml.XmlNode) As XamlControl
+		Private Shared Function GetXamlControl(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal xml As System.Xml.XmlNode) As XamlControl
 			Select Case xml.Name
 				Case GetType(TabItem).Name : Return New TabItem(provider)
 				Case GetType(Designer.Label).Name : Return New Designer.Label(provider)
@@ -723,7 +723,7 @@ Namespace Model.Designer
 			End Select
 		End Function
 
-		Public Shared Function GetXamlControl(ByVal provider As Providers.Provider, ByVal type As BaseFieldType, ByVal fieldName As String, ByVal builtInField As BuiltInField) As XamlControl
+		Public Shared Function GetXamlControl(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal type As BaseFieldType, ByVal fieldName As String, ByVal builtInField As BuiltInField) As XamlControl
 			Select Case type
 				Case Enums.Designer.BaseFieldType.Textbox : Return New Textbox(provider)
 				Case Enums.Designer.BaseFieldType.Integer : Return New [Integer](provider)

@@ -9,7 +9,7 @@ Namespace Model.DocumentNaming
         ''' </summary>
         ''' <param name="provider">The provider</param>
         ''' <param name="documentNaming">Enum for the right type of DocumentNaming</param>
-        Public Shared Function GetDocumentNaming(ByVal provider As Model.Providers.Provider,
+        Public Shared Function GetDocumentNaming(ByVal provider As GartaNia.Fundamentals.Model.Provider,
                                              ByVal documentNaming As Fundamentals.Enums.DocumentNaming,
                                              ByVal document As Document,
                                              ByVal actionType As Enums.ActionType,
@@ -25,13 +25,13 @@ Namespace Model.DocumentNaming
             End Select
         End Function
 
-        Protected _Provider As Model.Providers.Provider
+        Protected _Provider As GartaNia.Fundamentals.Model.Provider
         Friend _Document As Document
         Friend _NumberSeries As NumberSeries
 
         Public MustOverride Overrides Function ToString() As String
 
-        Protected Friend Sub New(ByVal provider As Model.Providers.Provider,
+        Protected Friend Sub New(ByVal provider As GartaNia.Fundamentals.Model.Provider,
                                  ByVal document As Document,
                                  ByVal numberSeries As NumberSeries)
             _Provider = provider
@@ -63,7 +63,7 @@ Namespace Model.DocumentNaming
         Private _ActionType As Enums.ActionType
 
         Private _GeneratedDocumentName As String
-        Protected Friend Sub New(ByVal provider As Model.Providers.Provider,
+        Protected Friend Sub New(ByVal provider As GartaNia.Fundamentals.Model.Provider,
                                  ByVal document As Document,
                                  ByVal actionType As Enums.ActionType,
                                  ByVal numberSeries As NumberSeries,

@@ -26,7 +26,7 @@ Namespace Model.Feature
 
         ' A Nothing result from the load is cached as an empty list, so the load is not retried.
         If _ShownFeatures Is Nothing Then
-          _ShownFeatures = New Fundamentals.GartaNiaObjectList(Of Integer)
+          _ShownFeatures = New GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Integer)
         End If
 
         Return _ShownFeatures

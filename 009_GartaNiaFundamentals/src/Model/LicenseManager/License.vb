@@ -391,7 +391,7 @@ Namespace Model.LicenseManager
 
 #Region " Shared "
 
-        Public Shared Function LoadById(ByVal provider As Fundamentals.Provider, ByVal licenseId As Integer) As License
+        Public Shared Function LoadById(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal licenseId As Integer) As License
 
             If provider Is Nothing Then
                 Throw New ArgumentNullException("provider")
@@ -400,7 +400,7 @@ Namespace Model.LicenseManager
             Return provider.License.LoadById(licenseId)
         End Function
 
-        Public Shared Function LoadByInstallationId(ByVal provider As Fundamentals.Provider, ByVal installationId As Integer) As GartaNiaObjectList(Of License)
+        Public Shared Function LoadByInstallationId(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal installationId As Integer) As GartaNiaObjectList(Of License)
             If provider Is Nothing Then
                 Throw New ArgumentNullException("provider")
             End If
@@ -424,7 +424,7 @@ Namespace Model.LicenseManager
             Me.Provider.License.Delete(Me.LicenseId)
         End Sub
 
-        Public Shared Sub Delete(ByVal provider As Fundamentals.Provider, ByVal licenseId As Integer)
+        Public Shared Sub Delete(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal licenseId As Integer)
             If provider Is Nothing Then
                 Throw New ArgumentNullException("provider")
             End If
@@ -449,7 +449,7 @@ Namespace Model.LicenseManager
             Return Me.Provider.License.ExistsAllowedModules(Me.LicenseId)
         End Function
 
-        Public Shared Function ExistsAllowedModules(provider As Fundamentals.Provider, licenseId As Integer) As Boolean
+        Public Shared Function ExistsAllowedModules(provider As GartaNia.Fundamentals.Model.Provider, licenseId As Integer) As Boolean
             If provider Is Nothing Then
                 Throw New ArgumentNullException("provider")
             End If
@@ -471,7 +471,7 @@ Namespace Model.LicenseManager
 
 #Region " Create "
 
-        Public Shared Function Create(ByVal provider As Fundamentals.Provider) As License
+        Public Shared Function Create(ByVal provider As GartaNia.Fundamentals.Model.Provider) As License
             If provider Is Nothing Then
                 Throw New ArgumentNullException("provider")
             End If

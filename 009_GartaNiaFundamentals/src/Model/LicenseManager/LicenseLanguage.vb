@@ -52,7 +52,7 @@ Namespace Model.LicenseManager
 #End Region
 
 #Region " Shared "
-    Public Shared Function LoadByLicenseId(ByVal provider As Fundamentals.Provider, ByVal licenseId As Integer) As GartaNiaObjectList(Of LicenseLanguage)
+    Public Shared Function LoadByLicenseId(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal licenseId As Integer) As GartaNiaObjectList(Of LicenseLanguage)
       If provider Is Nothing Then
         Throw New ArgumentNullException("provider")
       End If
@@ -66,7 +66,7 @@ Namespace Model.LicenseManager
       Me.Provider.LicenseLanguage.Save(Me)
     End Sub
 
-    Public Shared Sub SaveList(ByVal provider As Fundamentals.Provider, ByVal licenseLanguageList As GartaNiaObjectList(Of LicenseLanguage))
+    Public Shared Sub SaveList(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal licenseLanguageList As GartaNiaObjectList(Of LicenseLanguage))
       If provider Is Nothing Then
         Throw New ArgumentNullException("provider")
       End If
@@ -83,11 +83,11 @@ Namespace Model.LicenseManager
       Me.Provider.LicenseLanguage.Delete(Me.LicenseId, Me.Language)
     End Sub
 
-    Public Shared Sub Delete(ByVal provider As Fundamentals.Provider, ByVal licenseId As Integer, ByVal language As Fundamentals.Enums.Languages)
+    Public Shared Sub Delete(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal licenseId As Integer, ByVal language As Fundamentals.Enums.Languages)
       provider.LicenseLanguage.Delete(licenseId, language)
     End Sub
 
-    Public Shared Sub DeleteList(ByVal provider As Fundamentals.Provider, ByVal licenseId As Integer, ByVal licenseLanguageArr() As Fundamentals.Enums.Languages)
+    Public Shared Sub DeleteList(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal licenseId As Integer, ByVal licenseLanguageArr() As Fundamentals.Enums.Languages)
       If provider Is Nothing Then
         Throw New ArgumentNullException("provider")
       End If
@@ -105,7 +105,7 @@ Namespace Model.LicenseManager
 #End Region
 
 #Region " Create "
-    Public Shared Function Create(ByVal provider As Fundamentals.Provider) As LicenseLanguage
+    Public Shared Function Create(ByVal provider As GartaNia.Fundamentals.Model.Provider) As LicenseLanguage
       If provider Is Nothing Then
         Throw New ArgumentNullException("provider")
       End If

@@ -33,7 +33,7 @@ Namespace Model.LicenseManager
 
 #Region " Constructors "
 
-        Friend Sub New(ByVal provider As Fundamentals.Provider)
+        Friend Sub New(ByVal provider As GartaNia.Fundamentals.Model.Provider)
             MyBase.New(provider)
         End Sub
 
@@ -160,7 +160,7 @@ Namespace Model.LicenseManager
 
 #Region " Shared "
 
-        Public Shared Function LoadByLicenseId(ByVal provider As Fundamentals.Provider, ByVal licenseId As Integer) As GartaNiaObjectList(Of LicenseModule)
+        Public Shared Function LoadByLicenseId(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal licenseId As Integer) As GartaNiaObjectList(Of LicenseModule)
 
             If provider Is Nothing Then
                 Throw New ArgumentNullException("provider")
@@ -169,7 +169,7 @@ Namespace Model.LicenseManager
             Return provider.LicenseModule.LoadByLicenseId(licenseId)
         End Function
 
-        Public Shared Function LoadByLicenseIdModuleId(ByVal provider As Fundamentals.Provider, ByVal licenseId As Integer, ByVal moduleId As Integer) As LicenseModule
+        Public Shared Function LoadByLicenseIdModuleId(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal licenseId As Integer, ByVal moduleId As Integer) As LicenseModule
 
             If provider Is Nothing Then
                 Throw New ArgumentNullException("provider")
@@ -178,7 +178,7 @@ Namespace Model.LicenseManager
             Return provider.LicenseModule.LoadByLicenseIdModuleId(licenseId, moduleId)
         End Function
 
-        Public Function LoadAllowedModules(ByVal provider As Fundamentals.Provider) As GartaNiaObjectList(Of [Module])
+        Public Function LoadAllowedModules(ByVal provider As GartaNia.Fundamentals.Model.Provider) As GartaNiaObjectList(Of [Module])
             If provider Is Nothing Then
                 Throw New ArgumentNullException("provider")
             End If
@@ -195,7 +195,7 @@ Namespace Model.LicenseManager
             Me.Provider.LicenseModule.Save(Me)
         End Sub
 
-        Public Shared Sub SaveList(ByVal provider As Fundamentals.Provider, ByVal licenseModuleList As GartaNiaObjectList(Of LicenseModule))
+        Public Shared Sub SaveList(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal licenseModuleList As GartaNiaObjectList(Of LicenseModule))
 
             If provider Is Nothing Then
                 Throw New ArgumentNullException("provider")
@@ -215,7 +215,7 @@ Namespace Model.LicenseManager
             Me.Provider.LicenseModule.Delete(Me.LicenseModuleId)
         End Sub
 
-        Public Shared Sub Delete(ByVal provider As Fundamentals.Provider, ByVal licenseModuleId As Integer)
+        Public Shared Sub Delete(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal licenseModuleId As Integer)
             provider.LicenseModule.Delete(licenseModuleId)
         End Sub
 
@@ -230,7 +230,7 @@ Namespace Model.LicenseManager
 
 #Region " Create "
 
-        Public Shared Function Create(ByVal provider As Fundamentals.Provider) As LicenseModule
+        Public Shared Function Create(ByVal provider As GartaNia.Fundamentals.Model.Provider) As LicenseModule
             If provider Is Nothing Then
                 Throw New ArgumentNullException("provider")
             End If

@@ -834,7 +834,7 @@ Public Class Label : Inherits GartaNiaObject : Implements ICloneable
     ''' </para>
     ''' </summary>
     ''' <remarks>DELETE all custom "lable_item" by Language</remarks>
-    Public Shared Sub DeleteCustomsByListAndLanguage(provider As GartaNia.Fundamentals.Model.Providers.Provider, labelList As GartaNiaObjectList(Of Label), language As Enums.Languages)
+    Public Shared Sub DeleteCustomsByListAndLanguage(provider As GartaNia.Fundamentals.Model.Provider, labelList As GartaNiaObjectList(Of Label), language As Enums.Languages)
         If provider Is Nothing Then Throw New ArgumentNullException("provider")
 
         ' A list that is Nothing or empty makes no provider call.
@@ -850,7 +850,7 @@ Public Class Label : Inherits GartaNiaObject : Implements ICloneable
     ''' </para>
     ''' </summary>
     ''' <remarks>DELETE all custom "lable_item" by Language</remarks>
-    Public Sub DeleteCustomByLabelAndLanguage(provider As GartaNia.Fundamentals.Model.Providers.Provider, language As Enums.Languages)
+    Public Sub DeleteCustomByLabelAndLanguage(provider As GartaNia.Fundamentals.Model.Provider, language As Enums.Languages)
         ' The provider argument is used here, not this label's own Provider.
         If provider Is Nothing Then Throw New ArgumentNullException("provider")
 

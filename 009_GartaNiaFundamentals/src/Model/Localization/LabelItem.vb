@@ -117,7 +117,7 @@ Namespace Model.Localization
             Return Provider.LabelItem.Save(Me)
         End Function
 
-        Public Shared Function Save(provider As Fundamentals.Model.Providers.Provider, labelItem As LabelItem) As Integer
+        Public Shared Function Save(provider As GartaNia.Fundamentals.Model.Provider, labelItem As LabelItem) As Integer
             If provider Is Nothing Then Throw New ArgumentNullException("provider")
             Return provider.LabelItem.Save(labelItem)
         End Function
@@ -125,7 +125,7 @@ Namespace Model.Localization
         ''' <summary>
         ''' A list that is Nothing or empty makes no provider call.
         ''' </summary>
-        Public Shared Sub SaveList(provider As Fundamentals.Model.Providers.Provider, labelItemList As GartaNiaObjectList(Of LabelItem))
+        Public Shared Sub SaveList(provider As GartaNia.Fundamentals.Model.Provider, labelItemList As GartaNiaObjectList(Of LabelItem))
             If provider Is Nothing Then
                 Throw New ArgumentNullException("provider")
             Else
@@ -193,7 +193,7 @@ Namespace Model.Localization
         ''' <remarks>
         ''' This is a Shared method
         ''' </remarks>
-        Public Shared Function FromXml(provider As Fundamentals.Model.Providers.Provider, currentElement As System.Xml.XmlElement) As LabelItem
+        Public Shared Function FromXml(provider As GartaNia.Fundamentals.Model.Provider, currentElement As System.Xml.XmlElement) As LabelItem
             If provider Is Nothing Then Throw New ArgumentNullException("provider")
 
             ' The tag check ignores case and accepts either subclass name. The class created below
@@ -239,7 +239,7 @@ Namespace Model.Localization
 
 #End Region
 
-        Public Shared Function FromXml(provider As Fundamentals.Model.Providers.Provider, parentElement As System.Xml.XmlElement, name As String) As LabelItem
+        Public Shared Function FromXml(provider As GartaNia.Fundamentals.Model.Provider, parentElement As System.Xml.XmlElement, name As String) As LabelItem
             If provider Is Nothing Then Throw New ArgumentNullException("provider")
 
             ' The first child element whose name matches exactly, with case counted, is used. If

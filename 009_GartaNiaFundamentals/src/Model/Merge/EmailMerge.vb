@@ -116,7 +116,7 @@ Public Class EmailMerge : Inherits GartaNiaObject
         Return doc
     End Function
 
-    Public Function PerformMerge(text As String, Optional isHtmlText As Boolean = False, Optional ByRef PhraseDocuments As GartaNia.Fundamentals.GartaNiaObjectList(Of Document) = Nothing, Optional fillPhraseDocumentsByMetafields As Boolean = False, Optional ByRef PhraseDocumentsByMetafields As GartaNia.Fundamentals.GartaNiaObjectList(Of Document) = Nothing) As String
+    Public Function PerformMerge(text As String, Optional isHtmlText As Boolean = False, Optional ByRef PhraseDocuments As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Document) = Nothing, Optional fillPhraseDocumentsByMetafields As Boolean = False, Optional ByRef PhraseDocumentsByMetafields As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Document) = Nothing) As String
         Dim mergedText As String = text
         ' Order matters. Each tag is replaced once, so when a key appears in more than one set,
         ' custom values win over merge values, which win over standard values.

@@ -613,7 +613,7 @@ NoColumnView:
         ''' Friend, so nodes can be created only inside this assembly. FromXml and InitializeNode
         ''' create them through the derived classes.
         ''' </summary>
-        Friend Sub New(ByVal provider As Providers.Provider)
+        Friend Sub New(ByVal provider As GartaNia.Fundamentals.Model.Provider)
             MyBase.New(provider)
         End Sub
 
@@ -658,7 +658,7 @@ NoColumnView:
             Return 0
         End Function
 
-        Public Shared Function LoadByIdAndType(ByVal provider As Providers.Provider,
+        Public Shared Function LoadByIdAndType(ByVal provider As GartaNia.Fundamentals.Model.Provider,
                                                ByVal id As Integer,
                                                ByVal nodeType As NodeType,
                                                ByVal isShortcut As Boolean) As NodeBase
@@ -667,7 +667,7 @@ NoColumnView:
             Return provider.NodeBase.LoadByIdAndType(id, nodeType, isShortcut)
         End Function
 
-        Public Shared Function GetTreeToNode(ByVal provider As Providers.Provider,
+        Public Shared Function GetTreeToNode(ByVal provider As GartaNia.Fundamentals.Model.Provider,
                                              ByVal id As Integer,
                                              ByVal nodeType As NodeType,
                                              ByVal isShortcut As Boolean,
@@ -692,7 +692,7 @@ NoColumnView:
                                                    showDocuments)
         End Function
 
-        Public Shared Function LoadTreeLevel(ByVal provider As Providers.Provider,
+        Public Shared Function LoadTreeLevel(ByVal provider As GartaNia.Fundamentals.Model.Provider,
                                                  ByVal parentId As Integer,
                                                  ByVal parentType As NodeType,
                                                  ByVal nodeType As NodeType,
@@ -739,13 +739,13 @@ NoColumnView:
                                             skipPermissions)
         End Function
 
-        Public Shared Function GetTreePath(ByVal provider As Providers.Provider,
+        Public Shared Function GetTreePath(ByVal provider As GartaNia.Fundamentals.Model.Provider,
                                            ByVal parentId As Integer,
                                            ByVal parentType As NodeType,
                                            ByVal nodeType As NodeType) As GartaNiaObjectList(Of NodeBase)
             If (provider Is Nothing) Then Throw New ArgumentNullException("provider")
             Dim Ret As GartaNiaObjectList(Of NodeBase)
-            Dim Provider1 As Providers.Provider = Nothing
+            Dim Provider1 As GartaNia.Fundamentals.Model.Provider = Nothing
             'For some unknown reason this function does not work correctly in the web client 
             If TypeOf provider Is Providers.WebService.Provider Then
                 ' The web service provider is used through a clone for this call.
@@ -768,7 +768,7 @@ NoColumnView:
         End Function
 
 
-        Public Shared Function LoadTreeLevelPart(ByVal provider As Providers.Provider,
+        Public Shared Function LoadTreeLevelPart(ByVal provider As GartaNia.Fundamentals.Model.Provider,
                                                  ByVal nodeType As NodeType,
                                                  ByVal emailAddress As String,
                                                  ByVal treeType As TreeType,
@@ -979,7 +979,7 @@ NoColumnView:
         ''' name it is matched under. Type-specific attributes are read first, then the common ones
         ''' after the Select.
         ''' </summary>
-        Public Shared Function FromXml(ByVal provider As Providers.Provider, ByVal currentElement As System.Xml.XmlElement) As NodeBase
+        Public Shared Function FromXml(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal currentElement As System.Xml.XmlElement) As NodeBase
             Dim typeNameStr As String = currentElement.Name
             Dim newNode As NodeBase
 
@@ -1810,7 +1810,7 @@ NoColumnView:
         ''' File and FileFolder, ouId only to OUFolder, and isImageFolder only to FileFolder, where
         ''' it sets the folder type.
         ''' </summary>
-        Public Shared Function InitializeNode(ByVal provider As Providers.Provider,
+        Public Shared Function InitializeNode(ByVal provider As GartaNia.Fundamentals.Model.Provider,
                                              ByVal nodeId As Integer,
                                              ByVal nodeType As NodeType,
                                              Optional ByVal parentId As Integer = 0,
@@ -2006,7 +2006,7 @@ NoColumnView:
         ''' OU id stay 0 or empty, and the result is Nothing for node types InitializeNode does not
         ''' handle.
         ''' </summary>
-        Public Shared Function InitializeNodeForCCPContextMenuBuilder(ByVal provider As Providers.Provider,
+        Public Shared Function InitializeNodeForCCPContextMenuBuilder(ByVal provider As GartaNia.Fundamentals.Model.Provider,
                                                                       ByVal nodeId As Integer,
                                                                       ByVal nodeType As NodeType,
                                                                       ByVal parentNodeType As NodeType,
@@ -2038,7 +2038,7 @@ NoColumnView:
             Return node
         End Function
 
-        Public Shared Function LoadMixedObjectsMoveRootLevel(ByVal provider As Providers.Provider,
+        Public Shared Function LoadMixedObjectsMoveRootLevel(ByVal provider As GartaNia.Fundamentals.Model.Provider,
                                           ByVal MRUType As MostRecentlyUsedId,
                                           ByVal numberOfRecords As Integer,
                                           ByVal loadMRUFiles As Boolean,
@@ -2051,14 +2051,14 @@ NoColumnView:
                                                             loadDocuments)
         End Function
 
-        Public Shared Function LoadMixedObjectsKeywordAttachRootLevel(ByVal provider As Providers.Provider,
+        Public Shared Function LoadMixedObjectsKeywordAttachRootLevel(ByVal provider As GartaNia.Fundamentals.Model.Provider,
                                   ByVal numberOfRecords As Integer) As GartaNiaObjectList(Of NodeBase)
             If (provider Is Nothing) Then Throw New ArgumentNullException("provider")
 
             Return provider.NodeBase.LoadMixedObjectsKeywordAttachRootLevel(numberOfRecords)
         End Function
 
-        Public Shared Function MixedObjectsCheckMoveAllowed(ByVal provider As Providers.Provider,
+        Public Shared Function MixedObjectsCheckMoveAllowed(ByVal provider As GartaNia.Fundamentals.Model.Provider,
                                                         ByVal moveNodeList As GartaNiaObjectList(Of NodeBase),
                                                         ByVal targetNode As NodeBase) As Boolean
             If (provider Is Nothing) Then Throw New ArgumentNullException("provider")
@@ -2067,7 +2067,7 @@ NoColumnView:
                                                             targetNode)
         End Function
 
-        Public Shared Function MixedObjectsMove(ByVal provider As Providers.Provider,
+        Public Shared Function MixedObjectsMove(ByVal provider As GartaNia.Fundamentals.Model.Provider,
                                                 ByVal moveNodeList As GartaNiaObjectList(Of NodeBase),
                                                 ByVal targetNode As NodeBase,
                                                 Optional ByVal cultureName As String = "",
@@ -2313,7 +2313,7 @@ NoColumnView:
         ''' built from this node's Id rather than from recordId; the callers in this class pass
         ''' Me.Id, so the two agree.
         ''' </summary>
-        Function GetRelationForUserAndNode(ByVal provider As Providers.Provider, ByVal userId As Integer, ByVal recordId As Integer, ByVal nodeTypeId As Integer) As ExplorerViewUserRelation
+        Function GetRelationForUserAndNode(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal userId As Integer, ByVal recordId As Integer, ByVal nodeTypeId As Integer) As ExplorerViewUserRelation
             Dim r As ExplorerViewUserRelation = Nothing
             Dim s As String = String.Empty
             Try

@@ -122,7 +122,7 @@ Public Class TaskType
     ''' <summary>
     ''' Loads the object from the database
     ''' </summary>
-    ''' <param name="provider">The current GartaNia.Fundamentals.Provider object</param>
+    ''' <param name="provider">The current GartaNia.Fundamentals.Model.Provider object</param>
     ''' <param name="TaskTypeId">The ID of the TaskType object to load</param>
     ''' <returns>A TaskType object based on the data loaded from the database, Nothing possible!</returns>
     ''' <remarks>

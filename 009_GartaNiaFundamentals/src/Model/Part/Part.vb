@@ -43,7 +43,7 @@ Namespace Model.Part
         ''' The constructor is Friend, so code outside this assembly obtains parts from CreatePart,
         ''' the loaders or the XML readers.
         ''' </summary>
-        Friend Sub New(provider As GartaNia.Fundamentals.Model.Providers.Provider)
+        Friend Sub New(provider As GartaNia.Fundamentals.Model.Provider)
             MyBase.New(provider)
         End Sub
 

@@ -272,14 +272,14 @@ Namespace Model.Subscription
         ''' <summary>
         ''' The result has SubscriptionId 0 until Save assigns one.
         ''' </summary>
-        Public Shared Function Create(provider As Providers.Provider, recordId As Integer, tableId As Enums.TableId) As Subscription
+        Public Shared Function Create(provider As GartaNia.Fundamentals.Model.Provider, recordId As Integer, tableId As Enums.TableId) As Subscription
             Dim subscription = New Subscription(provider)
             subscription.RecordId = recordId
             subscription.TableId = tableId
             Return subscription
         End Function
 
-        Public Shared Function LoadById(provider As Providers.Provider, subscriptionId As Integer) As Subscription
+        Public Shared Function LoadById(provider As GartaNia.Fundamentals.Model.Provider, subscriptionId As Integer) As Subscription
             ' Zero returns Nothing before the provider is checked, so LoadById(Nothing, 0) does
             ' not throw. Negative ids throw ArgumentOutOfRangeException.
             If subscriptionId = 0 Then
@@ -294,28 +294,28 @@ Namespace Model.Subscription
             Return provider.Subscription.LoadById(subscriptionId)
         End Function
 
-		Public Shared Function LoadByObject(provider As Providers.Provider, recordId As Integer, tableId As Enums.TableId) As Subscription
+		Public Shared Function LoadByObject(provider As GartaNia.Fundamentals.Model.Provider, recordId As Integer, tableId As Enums.TableId) As Subscription
 			If provider Is Nothing Then
 				Throw New ArgumentNullException("provider")
 			End If
 			Return provider.Subscription.LoadByObject(recordId, tableId)
 		End Function
 
-        Public Shared Function LoadAll(provider As Providers.Provider) As GartaNiaObjectList(Of Subscription)
+        Public Shared Function LoadAll(provider As GartaNia.Fundamentals.Model.Provider) As GartaNiaObjectList(Of Subscription)
             If provider Is Nothing Then
                 Throw New ArgumentNullException("provider")
             End If
             Return provider.Subscription.LoadAll()
         End Function
 
-		Public Shared Function LoadAllByObject(provider As Providers.Provider, recordId As Integer, tableId As Enums.TableId) As GartaNiaObjectList(Of Subscription)
+		Public Shared Function LoadAllByObject(provider As GartaNia.Fundamentals.Model.Provider, recordId As Integer, tableId As Enums.TableId) As GartaNiaObjectList(Of Subscription)
 			If provider Is Nothing Then
 				Throw New ArgumentNullException("provider")
 			End If
 			Return provider.Subscription.LoadAllByObject(recordId, tableId)
 		End Function
 
-        Public Shared Function LoadReadyToSendMessage(provider As Providers.Provider) As GartaNiaObjectList(Of Subscription)
+        Public Shared Function LoadReadyToSendMessage(provider As GartaNia.Fundamentals.Model.Provider) As GartaNiaObjectList(Of Subscription)
             If provider Is Nothing Then
                 Throw New ArgumentNullException("provider")
             End If
@@ -353,7 +353,7 @@ Namespace Model.Subscription
         ''' <summary>
         ''' Only 0 is rejected here. Negative owner ids are passed on to the provider.
         ''' </summary>
-        Public Shared Function LoadByOwnerId(provider As Providers.Provider, ownerId As Integer) As GartaNiaObjectList(Of Subscription)
+        Public Shared Function LoadByOwnerId(provider As GartaNia.Fundamentals.Model.Provider, ownerId As Integer) As GartaNiaObjectList(Of Subscription)
             If ownerId = 0 Then
                 Return Nothing
             End If
@@ -406,7 +406,7 @@ Namespace Model.Subscription
         ''' provider must not be Nothing, because it supplies provider.SubscriptionUser for the
         ''' nested list.
         ''' </summary>
-        Public Shared Function FromXml(provider As Providers.Provider, currentElement As XmlElement) As Subscription
+        Public Shared Function FromXml(provider As GartaNia.Fundamentals.Model.Provider, currentElement As XmlElement) As Subscription
             Dim result = New Subscription(provider)
             With result
                 .SubscriptionId = GetInteger(currentElement, "subscriptionId")
@@ -446,7 +446,7 @@ Namespace Model.Subscription
 			Me.Provider.Subscription.Delete(Me.SubscriptionId)
 		End Sub
 
-		Public Shared Sub DeleteByObject(provider As Providers.Provider, recordId As Integer, tableId As Enums.TableId)
+		Public Shared Sub DeleteByObject(provider As GartaNia.Fundamentals.Model.Provider, recordId As Integer, tableId As Enums.TableId)
 			If provider Is Nothing Then
 				Throw New ArgumentNullException("provider")
 			End If
@@ -467,7 +467,7 @@ Namespace Model.Subscription
 #End Region
 #Region "GetSubscriptionIdByObjectAndSubscribedUserId"
 
-        Public Shared Function GetSubscriptionIdByObjectAndSubscribedUserId(provider As Providers.Provider, recordId As Integer, tableId As Enums.TableId, subscribedUserId As Integer) As Integer
+        Public Shared Function GetSubscriptionIdByObjectAndSubscribedUserId(provider As GartaNia.Fundamentals.Model.Provider, recordId As Integer, tableId As Enums.TableId, subscribedUserId As Integer) As Integer
             If provider Is Nothing Then
                 Throw New ArgumentNullException("provider")
             End If
@@ -595,7 +595,7 @@ Namespace Model.Subscription
 		'''	 Constructor
 		''' </summary>
 		''' <remarks></remarks>
-		Friend Sub New(provider As Providers.Provider)
+		Friend Sub New(provider As GartaNia.Fundamentals.Model.Provider)
 			' Friend, so outside code obtains instances through Create, FromXml or the provider.
 			MyBase.New(provider)
 		End Sub

@@ -90,7 +90,7 @@ Namespace Model.Subscription
         ''' The result has SubscriptionUserId and SubscriptionId 0. The caller must set
         ''' SubscriptionId before Save.
         ''' </summary>
-        Public Shared Function Create(provider As Providers.Provider) As SubscriptionUser
+        Public Shared Function Create(provider As GartaNia.Fundamentals.Model.Provider) As SubscriptionUser
             Dim subscriptionUser = New SubscriptionUser(provider)
             Return subscriptionUser
         End Function
@@ -113,7 +113,7 @@ Namespace Model.Subscription
             Return element
 		End Function
 
-		Public Shared Function FromXml(provider As Providers.Provider, currentElement As XmlElement) As SubscriptionUser
+		Public Shared Function FromXml(provider As GartaNia.Fundamentals.Model.Provider, currentElement As XmlElement) As SubscriptionUser
             Dim result = New SubscriptionUser(provider)
             With result
                 .SubscriptionUserId = GetInteger(currentElement, "subscriptionUserId")
@@ -140,7 +140,7 @@ Namespace Model.Subscription
         ''' <summary>
         ''' subscriptionId is not checked here. Zero or negative values go straight to the provider.
         ''' </summary>
-        Public Shared Function LoadBySubscriptionId(provider As Providers.Provider, subscriptionId As Integer) As GartaNiaObjectList(Of SubscriptionUser)
+        Public Shared Function LoadBySubscriptionId(provider As GartaNia.Fundamentals.Model.Provider, subscriptionId As Integer) As GartaNiaObjectList(Of SubscriptionUser)
             If provider Is Nothing Then
                 Throw New ArgumentNullException("provider")
             End If
@@ -162,7 +162,7 @@ Namespace Model.Subscription
         End Function
 
         <Obsolete("This method is obsolete", False)>
-		Public Shared Function NeedSendLog(provider As Providers.Provider, subscriptionUserId As Integer) As Boolean
+		Public Shared Function NeedSendLog(provider As GartaNia.Fundamentals.Model.Provider, subscriptionUserId As Integer) As Boolean
 			If provider Is Nothing Then
 				Throw New ArgumentNullException("provider")
 			End If
@@ -170,7 +170,7 @@ Namespace Model.Subscription
 		End Function
 #End Region
 
-		Friend Sub New(provider As Providers.Provider)
+		Friend Sub New(provider As GartaNia.Fundamentals.Model.Provider)
 			MyBase.New(provider)
 		End Sub
         ''' <summary>

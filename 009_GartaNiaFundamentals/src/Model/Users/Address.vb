@@ -14,7 +14,7 @@ Public Class Address
     ''' The constructor is Friend, so code outside this assembly must create instances through this
     ''' factory. A provider of Nothing is rejected.
     ''' </summary>
-    Public Shared Function Create(ByVal provider As Providers.Users.Provider) As Address
+    Public Shared Function Create(ByVal provider As GartaNia.Fundamentals.Model.Provider) As Address
         If (provider Is Nothing) Then Throw New ArgumentNullException("provider")
         Return New Address(provider)
     End Function
@@ -296,7 +296,7 @@ Public Class Address
         Return ThisElement
     End Function
 
-    Public Shared Function FromXml(ByVal provider As Providers.Users.Provider, ByVal currentElement As XmlElement) As Address
+    Public Shared Function FromXml(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal currentElement As XmlElement) As Address
 
         ' The element name must equal the class name "Address"; any other tag throws.
         If currentElement.Name <> GetType(Address).Name Then Throw New ArgumentException(String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", GetType(Address).Name, currentElement.Name))
@@ -337,7 +337,7 @@ Public Class Address
     ''' the address. Its tag name is not checked, unlike the other overload. It returns Nothing when
     ''' no such child exists.
     ''' </summary>
-    Public Shared Function FromXml(ByVal provider As Providers.Users.Provider, ByVal parentElement As XmlElement, ByVal name As String) As Address
+    Public Shared Function FromXml(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal parentElement As XmlElement, ByVal name As String) As Address
         If parentElement.HasChildNodes Then
             For Each Node As XmlNode In parentElement.ChildNodes
                 If Node.Name = name Then
@@ -379,7 +379,7 @@ Public Class Address
         Return Nothing
     End Function
 
-    Public Shared Function FromUserFriendlyXml(ByVal provider As Providers.Users.Provider, ByVal currentElement As XmlElement, ByVal version As String) As Address
+    Public Shared Function FromUserFriendlyXml(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal currentElement As XmlElement, ByVal version As String) As Address
 
         Dim ret As Address
 
@@ -395,7 +395,7 @@ Public Class Address
 
     End Function
 
-    Protected Shared Function FromUserFriendlyXmlVersion1_0(ByVal provider As Providers.Users.Provider, ByVal currentElement As XmlElement) As Address
+    Protected Shared Function FromUserFriendlyXmlVersion1_0(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal currentElement As XmlElement) As Address
 
         If currentElement.Name <> GetType(Address).Name Then Throw New ArgumentException(String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", GetType(Address).Name, currentElement.Name))
 
@@ -422,7 +422,7 @@ Public Class Address
         ' Methods does nothing for this class/object.
     End Sub
 
-    Public Shared Function LoadByParent(ByVal provider As Providers.Users.Provider, ByVal tableId As TableId, ByVal recordId As Integer) As GartaNiaObjectList(Of Address)
+    Public Shared Function LoadByParent(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal tableId As TableId, ByVal recordId As Integer) As GartaNiaObjectList(Of Address)
         If (provider Is Nothing) Then Throw New ArgumentNullException("provider")
         ' A record id of zero or less returns Nothing rather than an empty list, so callers must
         ' check for Nothing.
@@ -444,7 +444,7 @@ Public Class Address
     ''' <summary>
     ''' Checks if any addresss exist with this type.
     ''' </summary>
-    Public Shared Function ExistByType(ByVal provider As Providers.Users.Provider, ByVal addressTypeId As Integer) As Boolean
+    Public Shared Function ExistByType(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal addressTypeId As Integer) As Boolean
         If (provider Is Nothing) Then Throw New ArgumentNullException("provider")
 
         Return provider.Address.ExistByType(addressTypeId)
@@ -457,7 +457,7 @@ Public Class Address
     ''' <param name="recordId">Id of the record.</param>
     ''' <param name="tableId">One of the enumerations used to seperate company data from project detail data.</param>
     ''' <returns>Address or nothing if not found.</returns>
-    Public Shared Function LoadPrimaryByContactId(ByVal provider As Providers.Users.Provider, ByVal recordId As Integer, ByVal tableId As TableId) As Address
+    Public Shared Function LoadPrimaryByContactId(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal recordId As Integer, ByVal tableId As TableId) As Address
         If (provider Is Nothing) Then Throw New ArgumentNullException("provider")
         ' A record id of zero or less returns Nothing without calling the provider.
         If recordId <= 0 Then Return Nothing
@@ -466,7 +466,7 @@ Public Class Address
     End Function
 
 
-    Friend Sub New(ByVal provider As Providers.Users.Provider)
+    Friend Sub New(ByVal provider As GartaNia.Fundamentals.Model.Provider)
         MyBase.New(provider)
     End Sub
 

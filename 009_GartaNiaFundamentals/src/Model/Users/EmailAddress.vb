@@ -14,7 +14,7 @@ Public Class EmailAddress
     ''' The constructor is Friend, so code outside this assembly must create instances through this
     ''' factory. A provider of Nothing is rejected.
     ''' </summary>
-    Public Shared Function Create(ByVal provider As Providers.Users.Provider) As EmailAddress
+    Public Shared Function Create(ByVal provider As GartaNia.Fundamentals.Model.Provider) As EmailAddress
         If (provider Is Nothing) Then Throw New ArgumentNullException("provider")
         Return New EmailAddress(provider)
     End Function
@@ -176,7 +176,7 @@ Public Class EmailAddress
     ''' <summary>
     ''' No tag-name check is made here, so any element name is accepted.
     ''' </summary>
-    Public Shared Function FromXml(provider As Providers.Users.Provider, currentElement As XmlElement) As EmailAddress
+    Public Shared Function FromXml(provider As GartaNia.Fundamentals.Model.Provider, currentElement As XmlElement) As EmailAddress
 
         Dim obj As New EmailAddress(provider)
 
@@ -203,7 +203,7 @@ Public Class EmailAddress
     ''' This takes the first child named name that has a first child, and reads that first child as
     ''' the e-mail address. It returns Nothing when none is found.
     ''' </summary>
-    Public Shared Function FromXml(ByVal provider As Providers.Users.Provider, ByVal parentElement As XmlElement, ByVal name As String) As EmailAddress
+    Public Shared Function FromXml(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal parentElement As XmlElement, ByVal name As String) As EmailAddress
         If parentElement.HasChildNodes Then
             For Each Node As XmlNode In parentElement.ChildNodes
                 If Node.Name = name Then
@@ -239,7 +239,7 @@ Public Class EmailAddress
         Return Nothing
     End Function
 
-    Public Shared Function FromUserFriendlyXml(ByVal provider As Providers.Users.Provider, ByVal currentElement As XmlElement, ByVal version As String) As EmailAddress
+    Public Shared Function FromUserFriendlyXml(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal currentElement As XmlElement, ByVal version As String) As EmailAddress
 
         Dim ret As EmailAddress
 
@@ -255,7 +255,7 @@ Public Class EmailAddress
 
     End Function
 
-    Protected Shared Function FromUserFriendlyXmlVersion1_0(provider As Providers.Users.Provider, currentElement As XmlElement) As EmailAddress
+    Protected Shared Function FromUserFriendlyXmlVersion1_0(provider As GartaNia.Fundamentals.Model.Provider, currentElement As XmlElement) As EmailAddress
 
         Dim ret As New EmailAddress(provider)
 
@@ -288,7 +288,7 @@ Public Class EmailAddress
         ' Methods does nothing for this class/object.
     End Sub
 
-    Public Shared Function LoadByParent(ByVal provider As Providers.Users.Provider, ByVal tableId As TableId, ByVal recordId As Integer, Optional ByVal loadAddressType As Boolean = False) As GartaNiaObjectList(Of EmailAddress)
+    Public Shared Function LoadByParent(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal tableId As TableId, ByVal recordId As Integer, Optional ByVal loadAddressType As Boolean = False) As GartaNiaObjectList(Of EmailAddress)
         If (provider Is Nothing) Then Throw New ArgumentNullException("provider")
         ' A record id of zero or less returns Nothing rather than an empty list.
         If recordId <= 0 Then Return Nothing
@@ -296,7 +296,7 @@ Public Class EmailAddress
         ' Kopi af providers's - men da provider (i ovenstående distruktion) ikke bliver distrueret, sluttes
         ' forbindelsen til databasen/webservicen. Derfor klones provideren og smides væk inden kaldet frigives.
 
-        Dim clonedProvider As Providers.Users.Provider = Nothing
+        Dim clonedProvider As GartaNia.Fundamentals.Model.Provider = Nothing
         ' Only web-service providers are cloned. The clone serves this one call and is disposed
         ' afterwards, leaving the caller's provider untouched. Other providers are used directly
         ' and are not disposed here.
@@ -327,7 +327,7 @@ Public Class EmailAddress
     ''' <summary>
     ''' Checks if any Email Address exist with this type.
     ''' </summary>
-    Public Shared Function ExistByType(ByVal provider As Providers.Users.Provider, ByVal emailAddressTypeId As Integer) As Boolean
+    Public Shared Function ExistByType(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal emailAddressTypeId As Integer) As Boolean
         If (provider Is Nothing) Then Throw New ArgumentNullException("provider")
 
         Return provider.EmailAddress.ExistByType(emailAddressTypeId)
@@ -338,7 +338,7 @@ Public Class EmailAddress
     ''' </summary>
     ''' <param name="provider">Provider object used to create DAL connection.</param>
     ''' <param name="functionId">Only one Email Enum is allowed.</param>
-    Public Shared Function LoadForUsersWithModulePermission(ByVal provider As Providers.Users.Provider, ByVal functionId As Enums.[Function]) As GartaNiaObjectList(Of String)
+    Public Shared Function LoadForUsersWithModulePermission(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal functionId As Enums.[Function]) As GartaNiaObjectList(Of String)
         If (provider Is Nothing) Then Throw New ArgumentNullException("provider")
         ' A value with no matching member in Enums.Function, for example an integer cast to the
         ' enum, returns Nothing without reaching the provider.
@@ -354,7 +354,7 @@ Public Class EmailAddress
     ''' <param name="recordId">Id of the record.</param>
     ''' <param name="tableId">One of the enumerations used to seperate company data from project detail data.</param>
     ''' <returns>EmailAddress or nothing if not found.</returns>
-    Public Shared Function LoadPrimaryByContactId(ByVal provider As Providers.Users.Provider, ByVal recordId As Integer, ByVal tableId As TableId) As EmailAddress
+    Public Shared Function LoadPrimaryByContactId(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal recordId As Integer, ByVal tableId As TableId) As EmailAddress
         If (provider Is Nothing) Then Throw New ArgumentNullException("provider")
         ' A record id of zero or less returns Nothing without calling the provider.
         If recordId <= 0 Then Return Nothing
@@ -362,7 +362,7 @@ Public Class EmailAddress
         Return provider.EmailAddress.LoadPrimaryByContactId(recordId, tableId)
     End Function
 
-    Friend Sub New(ByVal provider As Providers.Users.Provider)
+    Friend Sub New(ByVal provider As GartaNia.Fundamentals.Model.Provider)
         MyBase.New(provider)
     End Sub
 

@@ -31,7 +31,7 @@ Namespace Objects.Synchronization
     ''' children.
     ''' </summary>
     Public Class GroupRelation
-        Inherits Core.Collections.BindingListBase(Of GroupRelationChild)
+        Inherits Objects.BindingListBase(Of GroupRelationChild)
         ' mapped to parent
 
 
@@ -67,7 +67,7 @@ Namespace Objects.Synchronization
     End Class
 
     Public Class GroupRelationArrayList
-        Inherits Core.Collections.BindingListBase(Of GroupRelation)
+        Inherits Objects.BindingListBase(Of GroupRelation)
 
         Private _synchronizeSource As Enums.SynchronizeSource
 

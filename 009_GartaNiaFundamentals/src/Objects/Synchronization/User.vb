@@ -146,7 +146,7 @@ Namespace Objects.Synchronization
     ''' SynchronizeSource.
     ''' </summary>
     Public Class UserArrayList
-        Inherits Core.Collections.BindingListBase(Of User)
+        Inherits Objects.BindingListBase(Of User)
 
         Private _synchronizeSource As Enums.SynchronizeSource
 

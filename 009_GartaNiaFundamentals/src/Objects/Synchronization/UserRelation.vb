@@ -30,7 +30,7 @@ Namespace Objects.Synchronization
     ''' The user sids of one group. Sid is the group's sid, written on the "group" element.
     ''' </summary>
     Public Class UserRelation
-        Inherits Core.Collections.BindingListBase(Of UserRelationChild)
+        Inherits Objects.BindingListBase(Of UserRelationChild)
         ' mapped to parent
 
 
@@ -68,7 +68,7 @@ Namespace Objects.Synchronization
     ''' Group-to-user relations exchanged as XML for directory synchronization.
     ''' </summary>
     Public Class UserRelationArrayList
-        Inherits Core.Collections.BindingListBase(Of UserRelation)
+        Inherits Objects.BindingListBase(Of UserRelation)
 
         Private _synchronizeSource As Enums.SynchronizeSource
 

@@ -206,7 +206,7 @@ Public Class Consultant
     ''' Account field is an Int32.
     ''' </summary>
     Private Class ConsultantLoadAll
-        Inherits StoredProcedureWrapperBase
+        Inherits Provider.StoredProcedureWrapperBase
 
         Private _ConsultantId As Int32
 
@@ -259,7 +259,7 @@ Public Class Consultant
     ''' result. Both must change if the columns change.
     ''' </summary>
     Private Class ConsultantLoadById
-        Inherits StoredProcedureWrapperBase
+        Inherits Provider.StoredProcedureWrapperBase
 
         Private _ConsultantId As Int32
 

@@ -8,8 +8,8 @@ Imports GartaNia.Fundamentals.My.NETFramework
 #If netstandard Then
 Imports GartaNia.Fundamentals.My.NETCore
 #End If
-Imports GartaNia.Fundamentals.Provider
-Imports GartaNia.Fundamentals.Provider.GartaNiaDB
+Imports GartaNia.Fundamentals.Model.Provider
+Imports GartaNia.Fundamentals.Model.Provider.GartaNiaDB
 
 Namespace Model.Providers.Database
   Partial Public Class Contact
@@ -20,7 +20,7 @@ Namespace Model.Providers.Database
 #Region "StoredProcedureWrapper for [Contact_LoadPrimaryCompanyByPersonId]"
 
     Partial Private Class Contact_LoadPrimaryCompanyByPersonId
-      Inherits StoredProcedureWrapperBase
+      Inherits Provider.StoredProcedureWrapperBase
 
       ''' <summary>
       ''' Column ordinals for the row that Contact_LoadPrimaryCompanyByPersonId returns. Each
@@ -128,7 +128,7 @@ Namespace Model.Providers.Database
     ''' property declares.
     ''' </summary>
     Private Class ContactLoadCompaniesByPersonId
-      Inherits StoredProcedureWrapperBase
+      Inherits Provider.StoredProcedureWrapperBase
 
       ' Auto generated
       Public Sub New(ByVal dataReader As Microsoft.Data.SqlClient.SqlDataReader)
@@ -486,7 +486,7 @@ Namespace Model.Providers.Database
     ''' procedure's own wrapper.
     ''' </summary>
     Private Class ContactLoadPersonsByCompanyId
-      Inherits StoredProcedureWrapperBase
+      Inherits Provider.StoredProcedureWrapperBase
 
       ' Auto generated
       Public Sub New(ByVal dataReader As Microsoft.Data.SqlClient.SqlDataReader)
@@ -824,7 +824,7 @@ Namespace Model.Providers.Database
 #Region "StoredProcedureWrapper for [ContactSearch]"
 
     Partial Private Class ContactSearch
-      Inherits StoredProcedureWrapperBase
+      Inherits Provider.StoredProcedureWrapperBase
 
       ' Auto generated
       Public Sub New(ByVal dataReader As Microsoft.Data.SqlClient.SqlDataReader)

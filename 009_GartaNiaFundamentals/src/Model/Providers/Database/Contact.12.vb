@@ -12,7 +12,7 @@ Namespace Model.Providers.Database
     Inherits AddressBook.Contact
 
     Partial Private Class ContactSearch
-      Inherits StoredProcedureWrapperBase
+      Inherits Provider.StoredProcedureWrapperBase
 
       'Calculated fields
       Private _CustomData As Int32
@@ -53,7 +53,7 @@ Namespace Model.Providers.Database
     ''' position. Each property turns that position into a typed value through GartaNiaDB.
     ''' </summary>
     Private Class ContactLoadChildrenForExplorer
-      Inherits StoredProcedureWrapperBase
+      Inherits Provider.StoredProcedureWrapperBase
 
       ''' <summary>
       ''' These fields hold column ordinals, not column values; GetOrdinal fills them in. As Int32
@@ -464,7 +464,7 @@ Namespace Model.Providers.Database
     ''' must be made in the wrapper that reads that procedure.
     ''' </summary>
     Private Class ContactLoadFiltered
-      Inherits StoredProcedureWrapperBase
+      Inherits Provider.StoredProcedureWrapperBase
 
       Private _ContactId As Int32
       Private _TableId As Int32
@@ -839,7 +839,7 @@ Namespace Model.Providers.Database
     ''' filtered wrappers read.
     ''' </summary>
     Private Class Contact_LoadPrimaryPersonByCompanyId
-      Inherits StoredProcedureWrapperBase
+      Inherits Provider.StoredProcedureWrapperBase
 
       ''' <summary>
       ''' The declaration order differs from the other wrappers, with CustomData and Account
@@ -1138,7 +1138,7 @@ Namespace Model.Providers.Database
     End Class
 
     Partial Private Class Contact_LoadListByIds
-      Inherits StoredProcedureWrapperBase
+      Inherits Provider.StoredProcedureWrapperBase
 
       ''' <summary>
       ''' Ordinals for the list-by-ids result. This set includes ShortcutContactTypeList, which no

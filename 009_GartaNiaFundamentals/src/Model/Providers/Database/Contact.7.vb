@@ -518,7 +518,7 @@ Namespace Model.Providers.Database
         End Function
 
 #End Region
-        Public Overrides Function GetDistributionArchiveLocation(contactId As Integer, caseArchiveMappingId As Integer) As Global.GartaNia.Fundamentals.GartaNiaObjectList(Of Global.GartaNia.Fundamentals.Model.File)
+        Public Overrides Function GetDistributionArchiveLocation(contactId As Integer, caseArchiveMappingId As Integer) As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Global.GartaNia.Fundamentals.Model.File)
             Dim results As New GartaNiaObjectList(Of Model.File)
             Dim dr As Contact_GetDistributionArchiveLocation = Nothing
             Dim treeNode As Model.File = Nothing

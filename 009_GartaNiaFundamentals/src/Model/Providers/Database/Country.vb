@@ -185,7 +185,7 @@ Namespace Model.Providers.Database
         ''' values, which is why _Name is an Integer.
         ''' </summary>
         Private Class CountryLoadById
-            Inherits GartaNia.Fundamentals.Model.Providers.Provider.StoredProcedureWrapperBase
+            Inherits GartaNia.Fundamentals.Model.Providers.Database.Provider.StoredProcedureWrapperBase
 
             Private _CountryId As Integer
             Private _Name As Integer
@@ -280,7 +280,7 @@ Namespace Model.Providers.Database
         ''' values.
         ''' </summary>
         Private Class CountryLoadAll
-            Inherits GartaNia.Fundamentals.Model.Providers.Provider.StoredProcedureWrapperBase
+            Inherits GartaNia.Fundamentals.Model.Providers.Database.Provider.StoredProcedureWrapperBase
 
             Private _CountryId As Integer
             Private _Name As Integer

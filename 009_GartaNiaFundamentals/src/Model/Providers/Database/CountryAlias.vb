@@ -135,7 +135,7 @@ Namespace Model.Providers.Database
         ''' ordinals, not values.
         ''' </summary>
         Private Class LoadByCountry
-            Inherits GartaNia.Fundamentals.Model.Providers.Provider.StoredProcedureWrapperBase
+            Inherits GartaNia.Fundamentals.Model.Providers.Database.Provider.StoredProcedureWrapperBase
 
             Private _CountryId As Integer
             Private _CountryAlias As Integer

@@ -250,7 +250,7 @@ Namespace Model.Providers.Database
         ''' once by name in GetOrdinal.
         ''' </summary>
         Private Class CurrencyLoadAll
-            Inherits GartaNia.Fundamentals.Model.Providers.Provider.StoredProcedureWrapperBase
+            Inherits GartaNia.Fundamentals.Model.Providers.Database.Provider.StoredProcedureWrapperBase
 
             Public Sub New(ByVal dataReader As SqlDataReader)
                 MyBase.New(dataReader)

@@ -12,7 +12,7 @@ Namespace Model.Providers.Database
     ''' and keeps no copy, so a value read after the reader has moved on belongs to the new row.
     ''' </summary>
     Private Class Document_LoadCheckedOutFromWebClient
-      Inherits StoredProcedureWrapperBase
+      Inherits Provider.StoredProcedureWrapperBase
 
       ''' <summary>
       ''' The reader is handed straight to the base class, and this class does no work of its own
@@ -423,7 +423,7 @@ Namespace Model.Providers.Database
     ''' DocumentIsBeingEditedNow.
     ''' </summary>
     Private Class DocumentLoadByWebCommentAttachmentId
-      Inherits StoredProcedureWrapperBase
+      Inherits Provider.StoredProcedureWrapperBase
 
       Public Sub New(ByVal dataReader As Microsoft.Data.SqlClient.SqlDataReader)
         MyBase.New(dataReader)
@@ -843,7 +843,7 @@ Namespace Model.Providers.Database
     End Class
 
     Partial Private Class Document_LoadDocumentListByDocumentIds
-      Inherits StoredProcedureWrapperBase
+      Inherits Provider.StoredProcedureWrapperBase
 
       ''' <summary>
       ''' Typed reader over one row of the document list loaded by a set of document ids. The class
@@ -1034,7 +1034,7 @@ Namespace Model.Providers.Database
     End Class
 
     Partial Private Class Document_LoadDocumentListWebPartDocumentsByParent
-      Inherits StoredProcedureWrapperBase
+      Inherits Provider.StoredProcedureWrapperBase
 
       ''' <summary>
       ''' Viewed, Locked and HasAttachment all come from the current row. Reading them after the

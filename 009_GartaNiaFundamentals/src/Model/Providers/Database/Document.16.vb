@@ -13,7 +13,7 @@ Partial Public Class Document
 #Region "Stored Procedure Wrapper classes"
 
   Partial Private Class SQL_GetDocumentsByCheckBox
-    Inherits Global.GartaNia.Commons.Database.Provider.StoredProcedureWrapperBase
+    Inherits GartaNia.Fundamentals.Model.Providers.Database.Provider.StoredProcedureWrapperBase
 
     ''' <summary>
     ''' Reads the row the reader is on now, so the value changes after every Read. SqlDataReader
@@ -289,7 +289,7 @@ Partial Public Class Document
   ''' shared ones.
   ''' </summary>
   Private Class DocumentLoadTemplatesByParentId_Wrapper
-    Inherits Global.GartaNia.Commons.Database.Provider.StoredProcedureWrapperBase
+    Inherits GartaNia.Fundamentals.Model.Providers.Database.Provider.StoredProcedureWrapperBase
     Private _DocumentId As Integer
     Private _RefNodeId As Integer
     Private _NodeType As Integer
@@ -542,7 +542,7 @@ Partial Public Class Document
   ''' must return each of these by exactly that name.
   ''' </summary>
   Private Class DocumentLoadRelatedTemplates_Wrapper
-    Inherits Global.GartaNia.Commons.Database.Provider.StoredProcedureWrapperBase
+    Inherits GartaNia.Fundamentals.Model.Providers.Database.Provider.StoredProcedureWrapperBase
     Private _DocumentId As Integer
     Private _RefNodeId As Integer
     Private _NodeType As Integer
@@ -828,7 +828,7 @@ Partial Public Class Document
   ''' over one result set, because each GetOrdinal throws on the columns that only it asks for.
   ''' </summary>
   Private Class DocumentLoadAllRelatedTemplates_Wrapper
-    Inherits Global.GartaNia.Commons.Database.Provider.StoredProcedureWrapperBase
+    Inherits GartaNia.Fundamentals.Model.Providers.Database.Provider.StoredProcedureWrapperBase
     Private _DocumentId As Integer
     Private _RefNodeId As Integer
     Private _NodeType As Integer
@@ -1086,7 +1086,7 @@ Partial Public Class Document
   End Class
 
   Partial Private Class DocumentLoadRelatedTemplatesByFileTypeId_Wrapper
-    Inherits Global.GartaNia.Commons.Database.Provider.StoredProcedureWrapperBase
+    Inherits GartaNia.Fundamentals.Model.Providers.Database.Provider.StoredProcedureWrapperBase
     ''' <summary>
     ''' These are the same twenty-nine column positions as in
     ''' DocumentLoadTemplatesByParentId_Wrapper, minus EmailTemplateSubject. Each must be resolved

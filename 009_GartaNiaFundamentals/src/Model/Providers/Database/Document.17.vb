@@ -10,7 +10,7 @@ Namespace Model.Providers.Database
 
 #Region " Wrappers "
 
-        Partial Private Class DocumentLoadRelatedTemplatesByFileTypeId_Wrapper : Inherits StoredProcedureWrapperBase
+        Partial Private Class DocumentLoadRelatedTemplatesByFileTypeId_Wrapper : Inherits Provider.StoredProcedureWrapperBase
 
             ''' <summary>
             ''' Positions are looked up by column name, so the procedure may return these 29 columns
@@ -254,7 +254,7 @@ Namespace Model.Providers.Database
         ''' related-template wrapper. The two are kept apart, so a column added to one procedure
         ''' needs its field, lookup and getter added here separately.
         ''' </summary>
-        Private Class DocumentLoadReportTemplatesByFileTypeId_Wrapper : Inherits StoredProcedureWrapperBase
+        Private Class DocumentLoadReportTemplatesByFileTypeId_Wrapper : Inherits Provider.StoredProcedureWrapperBase
 
             Private _DocumentId As Integer
             Private _RefNodeId As Integer
@@ -511,7 +511,7 @@ Namespace Model.Providers.Database
         End Class
 
 
-        Private Class DocumentLoadByTitle : Inherits StoredProcedureWrapperBase
+        Private Class DocumentLoadByTitle : Inherits Provider.StoredProcedureWrapperBase
 
             '---------------------------------------------------------------------------------------
             ' Methods
@@ -847,7 +847,7 @@ Namespace Model.Providers.Database
         End Class
 
 
-        Private Class LoadDocumentsByParentIdAndType : Inherits StoredProcedureWrapperBase
+        Private Class LoadDocumentsByParentIdAndType : Inherits Provider.StoredProcedureWrapperBase
 
             '---------------------------------------------------------------------------------------
             ' Methods
@@ -1027,7 +1027,7 @@ Namespace Model.Providers.Database
         End Class
 
 
-        Private Class LoadNativeDocumentsByParentIdAndType : Inherits StoredProcedureWrapperBase
+        Private Class LoadNativeDocumentsByParentIdAndType : Inherits Provider.StoredProcedureWrapperBase
 
             '---------------------------------------------------------------------------------------
             ' Methods
@@ -1182,7 +1182,7 @@ Namespace Model.Providers.Database
         End Class
 
 
-        Partial Private Class LoadAllDeletedNativeDocuments : Inherits StoredProcedureWrapperBase
+        Partial Private Class LoadAllDeletedNativeDocuments : Inherits Provider.StoredProcedureWrapperBase
 
             '---------------------------------------------------------------------------------------
             ' Fields

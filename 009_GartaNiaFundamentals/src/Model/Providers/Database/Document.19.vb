@@ -9,7 +9,7 @@ Namespace Model.Providers.Database
 #Region "Data"
 
         Partial Private Class Document_LoadLetterMergeSource
-            Inherits StoredProcedureWrapperBase
+            Inherits Provider.StoredProcedureWrapperBase
 
             ''' <summary>
             ''' The getters keep no value of their own. Each call goes back to the reader's current
@@ -114,7 +114,7 @@ Namespace Model.Providers.Database
         ''' further Read.
         ''' </summary>
         Private Class Document_LoadExcelReferences
-            Inherits StoredProcedureWrapperBase
+            Inherits Provider.StoredProcedureWrapperBase
 
 #Region "Constructor logic"
 
@@ -504,7 +504,7 @@ Namespace Model.Providers.Database
         ''' read the current row only.
         ''' </summary>
         Private Class Document_LoadDocumentByIdentity
-            Inherits StoredProcedureWrapperBase
+            Inherits Provider.StoredProcedureWrapperBase
 
 #Region "Constructor logic"
 
@@ -834,7 +834,7 @@ Namespace Model.Providers.Database
         ''' reader with Read and the getters follow it.
         ''' </summary>
         Private Class LoadAllByFileId
-            Inherits StoredProcedureWrapperBase
+            Inherits Provider.StoredProcedureWrapperBase
 
             Public Sub New(dataReader As Microsoft.Data.SqlClient.SqlDataReader)
                 MyBase.New(dataReader)
@@ -1024,7 +1024,7 @@ Namespace Model.Providers.Database
         End Class
 
         Partial Private Class LoadPhrasesByIdListDR_Wrapper
-            Inherits StoredProcedureWrapperBase
+            Inherits Provider.StoredProcedureWrapperBase
 
             Public Sub New(dataReader As Microsoft.Data.SqlClient.SqlDataReader)
                 MyBase.New(dataReader)

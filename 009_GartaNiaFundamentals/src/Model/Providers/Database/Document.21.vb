@@ -13,7 +13,7 @@ Namespace Model.Providers.Database
 #Region "Retrieve node by identity"
 
 		Partial Private Class LoadByNodeIdClass
-			Inherits StoredProcedureWrapperBase
+			Inherits Provider.StoredProcedureWrapperBase
 
 			Public ReadOnly Property IdentityType() As Integer
 				Get
@@ -161,7 +161,7 @@ Namespace Model.Providers.Database
 		End Function
 
 
-		Private Class DocumentDirectionLoadAll : Inherits StoredProcedureWrapperBase
+		Private Class DocumentDirectionLoadAll : Inherits Provider.StoredProcedureWrapperBase
 
 			Private _DocumentDirectionId As Integer
 			Private _LockSuggestionId As Integer

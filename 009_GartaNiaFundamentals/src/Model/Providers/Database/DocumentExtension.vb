@@ -8,7 +8,7 @@ Namespace Model.Providers.Database
 	Public Class DocumentExtension
 		Inherits GartaNia.Fundamentals.Model.Providers.DocumentExtension
 
-		Public Sub New(provider As GartaNia.Fundamentals.Model.Providers.Provider)
+		Public Sub New(provider As GartaNia.Fundamentals.Model.Provider)
 			MyBase.New(provider)
 		End Sub
 

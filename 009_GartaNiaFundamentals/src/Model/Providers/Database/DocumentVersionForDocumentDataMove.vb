@@ -5,7 +5,7 @@ Namespace Model.Providers.Database
 	Public Class DocumentVersionForDocumentDataMove
 		Inherits GartaNia.Fundamentals.Model.Providers.DocumentVersionForDocumentDataMove
 
-		Public Sub New(provider As GartaNia.Fundamentals.Model.Providers.Provider)
+		Public Sub New(provider As GartaNia.Fundamentals.Model.Provider)
 			MyBase.New(provider)
 		End Sub
 		

@@ -9,7 +9,7 @@ Namespace Model.Providers.Database
 	Public Class EncryptContract
 		Inherits GartaNia.Fundamentals.Model.Providers.EncryptContract
 
-		Public Sub New(provider As GartaNia.Fundamentals.Model.Providers.Provider)
+		Public Sub New(provider As GartaNia.Fundamentals.Model.Provider)
 			MyBase.New(provider)
 		End Sub
 

@@ -13,7 +13,7 @@ Partial Public Class File
   ''' private, so only File can create it.
   ''' </summary>
   Private Class FileLoadBySynchronizeSourceAndId
-    Inherits StoredProcedureWrapperBase
+    Inherits Provider.StoredProcedureWrapperBase
 
 #Region "  Attributes  "
 
@@ -616,7 +616,7 @@ Partial Public Class File
   ''' matching change both here and in GetOrdinal.
   ''' </summary>
   Private Class File_GetFileByNumberNoPermission
-    Inherits StoredProcedureWrapperBase
+    Inherits Provider.StoredProcedureWrapperBase
 
 #Region "  Attributes  "
 
@@ -993,7 +993,7 @@ Partial Public Class File
   End Class
 
   Partial Private Class FileLoadByPartId
-    Inherits StoredProcedureWrapperBase
+    Inherits Provider.StoredProcedureWrapperBase
 
 #Region "  Attributes  "
 

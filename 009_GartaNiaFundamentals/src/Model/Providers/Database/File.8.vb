@@ -17,7 +17,7 @@ Namespace Model.Providers.Database
         '''  Used in LoadByPartId method.
         ''' </summary>
         ''' ----------------------------------------------------------------------------- 
-        Partial Private Class FileLoadByPartId : Inherits StoredProcedureWrapperBase
+        Partial Private Class FileLoadByPartId : Inherits Provider.StoredProcedureWrapperBase
 
             Public ReadOnly Property IsLockedBy() As Integer
                 Get

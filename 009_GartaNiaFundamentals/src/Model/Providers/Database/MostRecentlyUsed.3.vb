@@ -83,7 +83,7 @@ Partial Public Class MostRecentlyUsed
 		Return dl
 	End Function
 
-	Public Overrides Function LoadMRUByType(ByVal type As Enums.MostRecentlyUsedId, ByVal number As Integer) As Fundamentals.GartaNiaObjectList(Of UsageLists.MostRecentlyUsedBaseItem)
+	Public Overrides Function LoadMRUByType(ByVal type As Enums.MostRecentlyUsedId, ByVal number As Integer) As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of UsageLists.MostRecentlyUsedBaseItem)
 		' The enum is passed on as its integer value, so both overloads read the same rows.
 		Return LoadMRUByTypeId(CInt(type), number)
 	End Function
@@ -169,7 +169,7 @@ Partial Public Class MostRecentlyUsed
 
 #Region "LoadMostRecentUsedFileTypes"
 
-	Public Overrides Function LoadMostRecentlyUsedFileTypes() As Fundamentals.GartaNiaObjectList(Of UsageLists.MostRecentlyUsedFileType)
+	Public Overrides Function LoadMostRecentlyUsedFileTypes() As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of UsageLists.MostRecentlyUsedFileType)
 		Dim dl As New GartaNiaObjectList(Of UsageLists.MostRecentlyUsedFileType)
 		Dim dr As LoadFileTypes = Nothing
 		Dim ObjectData As UsageLists.MostRecentlyUsedFileType
@@ -213,7 +213,7 @@ Partial Public Class MostRecentlyUsed
 
 #Region "LoadMostRecentUsedSearchCriterias"
 
-	Public Overrides Function LoadMostRecentlyUsedSearchCriterias() As Fundamentals.GartaNiaObjectList(Of UsageLists.MostRecentlyUsedSearchCriteria)
+	Public Overrides Function LoadMostRecentlyUsedSearchCriterias() As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of UsageLists.MostRecentlyUsedSearchCriteria)
 		Dim dl As New GartaNiaObjectList(Of UsageLists.MostRecentlyUsedSearchCriteria)
 		Dim dr As LoadSearchCriterias = Nothing
 		Dim ObjectData As UsageLists.MostRecentlyUsedSearchCriteria
@@ -255,7 +255,7 @@ Partial Public Class MostRecentlyUsed
 	''' Each template row may trigger up to three user lookups and one path lookup, so the cost
 	''' grows with numberOfTemplates.
 	''' </summary>
-	Public Overrides Function LoadMostRecentlyUsedTemplates(ByVal numberOfTemplates As Integer, ByVal loadOnlyDocx As Boolean) As Fundamentals.GartaNiaObjectList(Of UsageLists.MostRecentlyUsedTemplate)
+	Public Overrides Function LoadMostRecentlyUsedTemplates(ByVal numberOfTemplates As Integer, ByVal loadOnlyDocx As Boolean) As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of UsageLists.MostRecentlyUsedTemplate)
 		Dim MRUs As New GartaNiaObjectList(Of UsageLists.MostRecentlyUsedTemplate)
 		Dim dr As Load_MostRecentlyUsedTemplates = Nothing
 

@@ -8,7 +8,7 @@ Namespace Model.Providers.Database
 #Region "Private Class"
 
         Partial Private Class LoadMRUDocumentsByDocumentFormat
-            Inherits StoredProcedureWrapperBase
+            Inherits Provider.StoredProcedureWrapperBase
 
 #Region "Generated Code"
 
@@ -465,7 +465,7 @@ Namespace Model.Providers.Database
         ''' use, the use count and the record's text form.
         ''' </summary>
         Private Class LoadByType
-            Inherits StoredProcedureWrapperBase
+            Inherits Provider.StoredProcedureWrapperBase
 
             ''' <summary>
             ''' Only hands the reader to the base class. Columns are not resolved in this
@@ -563,7 +563,7 @@ Namespace Model.Providers.Database
         ''' </summary>
         Private Class LoadFileTypes
 
-            Inherits StoredProcedureWrapperBase
+            Inherits Provider.StoredProcedureWrapperBase
 
             Sub New(dataReader As Microsoft.Data.SqlClient.SqlDataReader)
                 MyBase.New(dataReader)
@@ -624,7 +624,7 @@ Namespace Model.Providers.Database
         ''' </summary>
         Private Class LoadSearchCriterias
 
-            Inherits StoredProcedureWrapperBase
+            Inherits Provider.StoredProcedureWrapperBase
 
             Sub New(dataReader As Microsoft.Data.SqlClient.SqlDataReader)
                 MyBase.New(dataReader)
@@ -679,7 +679,7 @@ Namespace Model.Providers.Database
         ''' own.
         ''' </summary>
         Private Class Load_MostRecentlyUsedTemplates
-            Inherits StoredProcedureWrapperBase
+            Inherits Provider.StoredProcedureWrapperBase
 
 #Region "Generated Code"
 
@@ -1039,7 +1039,7 @@ Namespace Model.Providers.Database
         End Class
 
         Partial Private Class Load_MostRecentlyMoveFileDocumentFolderLocation
-            Inherits StoredProcedureWrapperBase
+            Inherits Provider.StoredProcedureWrapperBase
 
             ''' <summary>
             ''' Reader for recently used folder locations offered when moving files. Unlike the

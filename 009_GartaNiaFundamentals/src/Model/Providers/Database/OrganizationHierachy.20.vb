@@ -595,7 +595,7 @@ Namespace Model.Providers.Database
         End Function
 
         Partial Private Class LoadDailyMailAttachments
-            Inherits GartaNia.Fundamentals.Provider.StoredProcedureWrapperBase
+            Inherits GartaNia.Fundamentals.Model.Providers.Database.Provider.StoredProcedureWrapperBase
 
 
             Public Sub New(ByVal dataReader As SqlDataReader)

@@ -14,7 +14,7 @@ Namespace Model.Providers.Database
         Inherits Providers.OrganizationHierachy
 
         Partial Private Class OrganizationHierachy_LoadDailyMail
-            Inherits StoredProcedureWrapperBase
+            Inherits Provider.StoredProcedureWrapperBase
 
             ''' <summary>
             ''' Typed view of one daily-mail row. No property stores a value of its own: each access
@@ -218,7 +218,7 @@ Namespace Model.Providers.Database
         ''' GetOrdinal, and each property then reads the current row by position.
         ''' </summary>
         Private Class OrganizationHierachy_LoadOfflineDocuments
-            Inherits StoredProcedureWrapperBase
+            Inherits Provider.StoredProcedureWrapperBase
 
             ''' <summary>
             ''' Only hands the reader to the base class. Column positions are filled in by
@@ -694,7 +694,7 @@ Namespace Model.Providers.Database
         ''' access.
         ''' </summary>
         Private Class OrganizationHierachy_LoadOUsByParent
-            Inherits StoredProcedureWrapperBase
+            Inherits Provider.StoredProcedureWrapperBase
 
             Public Sub New(ByVal dataReader As SqlDataReader)
 
@@ -864,7 +864,7 @@ Namespace Model.Providers.Database
         ''' the unit reader, and it adds FolderID, RefNodeId, NodeType and OUid.
         ''' </summary>
         Private Class OrganizationHierachy_LoadOUFoldersByParent
-            Inherits StoredProcedureWrapperBase
+            Inherits Provider.StoredProcedureWrapperBase
 
             Public Sub New(ByVal dataReader As SqlDataReader)
 
@@ -1040,7 +1040,7 @@ Namespace Model.Providers.Database
         End Class
 
         Partial Private Class OrganizationHierachy_LoadFileFoldersByParent
-            Inherits StoredProcedureWrapperBase
+            Inherits Provider.StoredProcedureWrapperBase
 
             ''' <summary>
             ''' Only hands the reader to the base class. The thirty-three column positions are

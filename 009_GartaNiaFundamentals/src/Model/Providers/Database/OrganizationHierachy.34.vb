@@ -13,7 +13,7 @@ Namespace Model.Providers.Database
         ''' else is cached in the object.
         ''' </summary>
         Private Class OrganizationHierachy_LoadAutomaticDiscardingArchieveItemsByParent
-            Inherits StoredProcedureWrapperBase
+            Inherits Provider.StoredProcedureWrapperBase
             ''' <summary>
             ''' Column positions filled in GetOrdinal. Adding a column means adding a field here, a
             ''' lookup string there and a getter below; leaving out the lookup leaves the field at
@@ -845,7 +845,7 @@ Namespace Model.Providers.Database
         End Class
 
         Private Partial Class OrganizationHierachy_LoadAutomaticDiscardingArchieveDocumentsByParent
-            Inherits StoredProcedureWrapperBase
+            Inherits Provider.StoredProcedureWrapperBase
 
             ''' <summary>
             ''' Same call and same -1 argument as CertifiedBySigning in the items class; keep the
@@ -883,7 +883,7 @@ Namespace Model.Providers.Database
         End Class
 
         Private Partial Class OrganizationHierachy_LoadTemplateArchiveDocumentsByParent
-            Inherits StoredProcedureWrapperBase
+            Inherits Provider.StoredProcedureWrapperBase
 
             ''' <summary>
             ''' Positions, not values. Like every ordinal field, each starts at 0 and points at the

@@ -18,7 +18,7 @@ Namespace Model.Providers.Database
                         End Get
                     End Property
 
-                    Public Sub New(ByVal provider As Model.Providers.Provider)
+                    Public Sub New(ByVal provider As GartaNia.Fundamentals.Model.Provider)
                         MyBase.New(provider)
                     End Sub
 
@@ -70,7 +70,7 @@ Namespace Model.Providers.Database
                     End Function
 
                     Private Class ReportCustomerLoadByReportId
-                        Inherits Model.Providers.Provider.StoredProcedureWrapperBase
+                        Inherits GartaNia.Fundamentals.Model.Providers.Database.Provider.StoredProcedureWrapperBase
 
                         Public Sub New(ByVal dataReader As Microsoft.Data.SqlClient.SqlDataReader)
                             MyBase.New(dataReader)

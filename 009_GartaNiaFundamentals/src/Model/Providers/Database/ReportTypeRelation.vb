@@ -18,7 +18,7 @@ Namespace Model.Providers.Database
       End Get
     End Property
 
-    Public Sub New(ByVal provider As Model.Providers.Provider)
+    Public Sub New(ByVal provider As GartaNia.Fundamentals.Model.Provider)
       MyBase.New(provider)
     End Sub
 
@@ -101,7 +101,7 @@ Namespace Model.Providers.Database
     End Function
 
     Private Class LoadByReportIdDR
-      Inherits Model.Providers.Provider.StoredProcedureWrapperBase
+      Inherits GartaNia.Fundamentals.Model.Providers.Database.Provider.StoredProcedureWrapperBase
 
       Public Sub New(dataReader As Microsoft.Data.SqlClient.SqlDataReader)
         MyBase.New(dataReader)

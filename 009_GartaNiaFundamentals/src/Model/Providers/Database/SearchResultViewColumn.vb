@@ -12,7 +12,7 @@ Namespace Model.Providers.Database
         Inherits Model.Providers.SearchResultViewColumn
 
 #Region "Constructor"
-        Public Sub New(provider As Model.Providers.Provider)
+        Public Sub New(provider As GartaNia.Fundamentals.Model.Provider)
             MyBase.New(provider)
         End Sub
 #End Region 'Constructor	
@@ -156,7 +156,7 @@ Namespace Model.Providers.Database
         ''' as FieldName use Integer fields.
         ''' </summary>
         Private Class LoadBySearchResultViewIdDR
-            Inherits Model.Providers.Provider.StoredProcedureWrapperBase
+            Inherits GartaNia.Fundamentals.Model.Providers.Database.Provider.StoredProcedureWrapperBase
 
             Private _SearchResultViewColumnId As Integer
             Private _SearchResultViewId As Integer

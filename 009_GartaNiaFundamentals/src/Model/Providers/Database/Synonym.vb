@@ -9,7 +9,7 @@ Namespace Model.Providers.Database
         Inherits Model.Providers.Search.Synonym
 
 #Region "New"
-        Public Sub New(provider As Model.Providers.Provider)
+        Public Sub New(provider As GartaNia.Fundamentals.Model.Provider)
             MyBase.New(provider)
         End Sub
 #End Region 'New	
@@ -205,7 +205,7 @@ Namespace Model.Providers.Database
         ''' The fields hold column ordinals, which are resolved by name.
         ''' </summary>
         Private Class SynonymLoadAll
-            Inherits Model.Providers.Provider.StoredProcedureWrapperBase
+            Inherits GartaNia.Fundamentals.Model.Providers.Database.Provider.StoredProcedureWrapperBase
 
             Private _SynonymId As Integer
             Private _Word As Integer
@@ -293,7 +293,7 @@ Namespace Model.Providers.Database
         ''' The fields hold the ordinals of the SynonymId and Word columns.
         ''' </summary>
         Private Class SynonymLoadByWord
-            Inherits Model.Providers.Provider.StoredProcedureWrapperBase
+            Inherits GartaNia.Fundamentals.Model.Providers.Database.Provider.StoredProcedureWrapperBase
 
             Private _SynonymId As Integer
             Private _Word As Integer
@@ -451,7 +451,7 @@ Namespace Model.Providers.Database
         End Function
 
         Private Class SynonymLoadById
-            Inherits Model.Providers.Provider.StoredProcedureWrapperBase
+            Inherits GartaNia.Fundamentals.Model.Providers.Database.Provider.StoredProcedureWrapperBase
 
             Private _SynonymId As Integer
             Private _Word As Integer

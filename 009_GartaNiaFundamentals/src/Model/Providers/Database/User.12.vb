@@ -11,7 +11,7 @@ Namespace Model.Providers.Database
 #Region " Support internal classes "
 
     Partial Private Class SelectUsersByGroupId
-      Inherits Common.Provider.StoredProcedureWrapperBase
+      Inherits GartaNia.Fundamentals.Model.Providers.Database.Provider.StoredProcedureWrapperBase
 
 #Region " Database access functions "
 
@@ -150,7 +150,7 @@ Namespace Model.Providers.Database
     ''' each property reads one column of the current row.
     ''' </summary>
     Private Class UserSearchLike
-      Inherits Common.Provider.StoredProcedureWrapperBase
+      Inherits GartaNia.Fundamentals.Model.Providers.Database.Provider.StoredProcedureWrapperBase
 
       ''' <summary>
       ''' These hold column positions found by name in GetOrdinal. For example, if the procedure
@@ -563,7 +563,7 @@ Namespace Model.Providers.Database
     ''' of the profile, sync and access-right columns that the search and lookup readers carry.
     ''' </summary>
     Private Class UserLoadNeedIndexing
-      Inherits Common.Provider.StoredProcedureWrapperBase
+      Inherits GartaNia.Fundamentals.Model.Providers.Database.Provider.StoredProcedureWrapperBase
 
       ''' <summary>
       ''' These hold column positions resolved by name. A missing column makes GetOrdinal throw
@@ -802,7 +802,7 @@ Namespace Model.Providers.Database
     ''' columns.
     ''' </summary>
     Private Class UserLoadActive
-      Inherits Common.Provider.StoredProcedureWrapperBase
+      Inherits GartaNia.Fundamentals.Model.Providers.Database.Provider.StoredProcedureWrapperBase
 
       Private _UserId As Integer
       Private _Account As Integer
@@ -1135,7 +1135,7 @@ Namespace Model.Providers.Database
     ''' empty result yields no rows to read.
     ''' </summary>
     Private Class GetUserSubGroupsDR
-      Inherits Common.Provider.StoredProcedureWrapperBase
+      Inherits GartaNia.Fundamentals.Model.Providers.Database.Provider.StoredProcedureWrapperBase
       ''' <summary>
       ''' This holds the position of "GroupId" in the result. With one column it resolves to 0.
       ''' </summary>
@@ -1161,7 +1161,7 @@ Namespace Model.Providers.Database
     End Class
 
     Partial Private Class LoadUserByAccount
-      Inherits Common.Provider.StoredProcedureWrapperBase
+      Inherits GartaNia.Fundamentals.Model.Providers.Database.Provider.StoredProcedureWrapperBase
 
       ''' <summary>
       ''' These hold column positions for the account lookup result. Until they are assigned, each

@@ -22,7 +22,7 @@ Partial Public Class User
 #Region "Classes"
 #Region "Loading"
     Partial Private Class UserLoadMarkedAsWeb
-        Inherits StoredProcedureWrapperBase
+        Inherits Provider.StoredProcedureWrapperBase
 
         ''' <summary>
         ''' Nothing is cached in this class. Each property read passes the stored position to
@@ -116,7 +116,7 @@ Partial Public Class User
     ''' Wraps a result set that carries a single Cpr column and exposes it as text.
     ''' </summary>
     Private Class GetCpr
-        Inherits StoredProcedureWrapperBase
+        Inherits Provider.StoredProcedureWrapperBase
 
         ''' <summary>
         ''' Position of the Cpr column. It is 0 until GetOrdinal assigns it.
@@ -154,7 +154,7 @@ Partial Public Class User
     ''' access flags, the login window, and one set each of address, e-mail and phone columns.
     ''' </summary>
     Private Class UserLoadUsersByAccessRelation
-        Inherits StoredProcedureWrapperBase
+        Inherits Provider.StoredProcedureWrapperBase
 
         ''' <summary>
         ''' These fields hold column positions, not values, which is why even the String and Date
@@ -577,7 +577,7 @@ Partial Public Class User
     ''' of users with client access.
     ''' </summary>
     Private Class UserLoadWithAccessClient
-        Inherits StoredProcedureWrapperBase
+        Inherits Provider.StoredProcedureWrapperBase
 
         ''' <summary>
         ''' Column positions, not values. Each field is 0 until GetOrdinal assigns it, so GetOrdinal
@@ -965,7 +965,7 @@ Partial Public Class User
     End Class
 
     Partial Private Class UserLoadWithAccessPortal
-        Inherits StoredProcedureWrapperBase
+        Inherits Provider.StoredProcedureWrapperBase
 
         ''' <summary>
         ''' Column positions for the same fifty names as the other full user wrappers. Each field is

@@ -11,7 +11,7 @@ Namespace Model.Providers.Database
 
 #Region "User Select by Id"
         Partial Private Class SelectById
-            Inherits StoredProcedureWrapperBase
+            Inherits Provider.StoredProcedureWrapperBase
 
 
             ''' <summary>
@@ -414,7 +414,7 @@ Namespace Model.Providers.Database
         ''' on it.
         ''' </summary>
         Private Class UserLoadByUserIdList
-            Inherits StoredProcedureWrapperBase
+            Inherits Provider.StoredProcedureWrapperBase
 
             Private _UserId As Integer
             Private _Account As Integer
@@ -780,7 +780,7 @@ Namespace Model.Providers.Database
         ''' cannot take those values from it.
         ''' </summary>
         Private Class UserLoadAll
-            Inherits StoredProcedureWrapperBase
+            Inherits Provider.StoredProcedureWrapperBase
 
             Private _UserId As Integer
             Private _UserName As Integer
@@ -1073,7 +1073,7 @@ Namespace Model.Providers.Database
 
 
         Partial Private Class UserLoadAllForSubstitution
-            Inherits StoredProcedureWrapperBase
+            Inherits Provider.StoredProcedureWrapperBase
 
             ''' <summary>
             ''' Reader wrapper for the substitution list. Its fields are UserLoadAll's columns plus

@@ -21,7 +21,7 @@ Namespace Model.Providers.Database
       End Get
     End Property
 
-    Public Sub New(ByVal provider As Model.Providers.Provider)
+    Public Sub New(ByVal provider As GartaNia.Fundamentals.Model.Provider)
       MyBase.New(provider)
     End Sub
 
@@ -237,7 +237,7 @@ Namespace Model.Providers.Database
     ''' chosen by the wrapper type.
     ''' </summary>
     Private Class VersionLoadAll
-      Inherits Model.Providers.Provider.StoredProcedureWrapperBase
+      Inherits GartaNia.Fundamentals.Model.Providers.Database.Provider.StoredProcedureWrapperBase
 
       Public Sub New(ByVal dataReader As Microsoft.Data.SqlClient.SqlDataReader)
         MyBase.New(dataReader)

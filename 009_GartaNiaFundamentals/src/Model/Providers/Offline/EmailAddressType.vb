@@ -116,7 +116,7 @@ Namespace Model.Providers.Offline
 			End If
 		End Function
 
-		Public Overrides Function LoadByTableId(ByVal tableId As Fundamentals.Enums.TableId) As GartaNia.Fundamentals.Model.Infrastructure.GartaNiaObjectList(Of Model.AddressBook.EmailAddressType)
+		Public Overrides Function LoadByTableId(ByVal tableId As Fundamentals.Enums.TableId) As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.AddressBook.EmailAddressType)
 			' Loads with translated labels, so this list and the Outlook alias lookup built on it
 			' carry translated names.
 			Dim list As GartaNiaObjectList(Of Model.AddressBook.EmailAddressType) = Me.LoadAll(True)

@@ -69,7 +69,7 @@ Namespace Model.Providers.Offline
 			End If
 		End Function
 
-		Public Overrides Sub SaveList(ByVal zipCodes As Model.Infrastructure.GartaNiaObjectList(Of Model.AddressBook.ZipCode), ByVal ignoreStreet As Boolean)
+		Public Overrides Sub SaveList(ByVal zipCodes As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.AddressBook.ZipCode), ByVal ignoreStreet As Boolean)
 			If Not Me.SharedOnlineProvider Is Nothing Then
 				Me.SharedOnlineProvider.ZipCode.SaveList(zipCodes, ignoreStreet)
 				Me.ClearCashe()

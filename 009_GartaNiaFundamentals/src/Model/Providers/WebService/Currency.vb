@@ -45,7 +45,7 @@ Namespace Model.Providers.Webservice
         ''' <summary>
         ''' When a cache exists, the cached list is returned and the server is not called.
         ''' </summary>
-        Public Overrides Function LoadAll() As DataTypes.GartaNiaObjectList(Of Model.Currency.Currency)
+        Public Overrides Function LoadAll() As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.Currency.Currency)
             If CacheExists Then
                 Return SharedOfflineProvider.Currency.LoadAll
             End If
@@ -58,8 +58,8 @@ Namespace Model.Providers.Webservice
                 Return Nothing
             End If
 
-            Dim toReturn As New DataTypes.GartaNiaObjectList(Of Model.Currency.Currency)
-            Return DataTypes.GartaNiaObjectList(Of Model.Currency.Currency).FromXmlString(Provider.Currency, response.ToString)
+            Dim toReturn As New GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.Currency.Currency)
+            Return GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.Currency.Currency).FromXmlString(Provider.Currency, response.ToString)
         End Function
 
 

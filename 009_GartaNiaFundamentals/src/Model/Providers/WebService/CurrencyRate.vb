@@ -64,7 +64,7 @@ Namespace Model.Providers.WebService
         ''' The first argument is sent under the key "currencyId". recordCount is passed unchanged
         ''' to the cache or to the server.
         ''' </summary>
-        Public Overrides Function LoadByCurrencyId(currencyRateId As Integer, recordCount As Integer) As DataTypes.GartaNiaObjectList(Of Model.Currency.CurrencyRate)
+        Public Overrides Function LoadByCurrencyId(currencyRateId As Integer, recordCount As Integer) As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.Currency.CurrencyRate)
             If CacheExists Then
                 Return SharedOfflineProvider.CurrencyRate.LoadByCurrencyId(currencyRateId, recordCount)
             End If
@@ -78,8 +78,8 @@ Namespace Model.Providers.WebService
                 Return Nothing
             End If
 
-            Dim toReturn As New DataTypes.GartaNiaObjectList(Of Model.Currency.CurrencyRate)
-            Return DataTypes.GartaNiaObjectList(Of Model.Currency.CurrencyRate).FromXmlString(Provider.CurrencyRate, response.ToString)
+            Dim toReturn As New GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.Currency.CurrencyRate)
+            Return GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.Currency.CurrencyRate).FromXmlString(Provider.CurrencyRate, response.ToString)
         End Function
 
 
@@ -87,7 +87,7 @@ Namespace Model.Providers.WebService
         ''' Returns the list of rates for one effective date. Returns Nothing when the server
         ''' returned null.
         ''' </summary>
-        Public Overrides Function LoadByDate(effectiveDate As Date) As DataTypes.GartaNiaObjectList(Of Model.Currency.CurrencyRate)
+        Public Overrides Function LoadByDate(effectiveDate As Date) As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.Currency.CurrencyRate)
             If CacheExists Then
                 Return SharedOfflineProvider.CurrencyRate.LoadByDate(effectiveDate)
             End If
@@ -100,7 +100,7 @@ Namespace Model.Providers.WebService
                 Return Nothing
             End If
 
-            Return DataTypes.GartaNiaObjectList(Of Model.Currency.CurrencyRate).FromXmlString(Provider.CurrencyRate, response.ToString)
+            Return GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.Currency.CurrencyRate).FromXmlString(Provider.CurrencyRate, response.ToString)
         End Function
 
 

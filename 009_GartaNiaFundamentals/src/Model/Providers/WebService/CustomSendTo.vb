@@ -43,7 +43,7 @@ Namespace Model.Providers.WebService
         ''' Returns Nothing when the server returned null. Otherwise the reply text is parsed as an
         ''' XML list.
         ''' </summary>
-        Public Overrides Function LoadAll() As DataTypes.GartaNiaObjectList(Of Model.CustomSendTo)
+        Public Overrides Function LoadAll() As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.CustomSendTo)
             Dim request As New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request
 
             Dim response = WebServiceProvider.Execute(Job.CustomSendTo_Command_LoadAll, request)
@@ -52,11 +52,11 @@ Namespace Model.Providers.WebService
                 Return Nothing
             End If
 
-            Dim toReturn As New DataTypes.GartaNiaObjectList(Of Model.CustomSendTo)
-            Return DataTypes.GartaNiaObjectList(Of Model.CustomSendTo).FromXmlString(Provider.CustomSendTo, response.ToString)
+            Dim toReturn As New GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.CustomSendTo)
+            Return GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.CustomSendTo).FromXmlString(Provider.CustomSendTo, response.ToString)
         End Function
 
-        Public Overrides Function LoadByTypeId(ByVal typeId As Model.CustomSendTo.ItemType) As DataTypes.GartaNiaObjectList(Of Model.CustomSendTo)
+        Public Overrides Function LoadByTypeId(ByVal typeId As Model.CustomSendTo.ItemType) As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.CustomSendTo)
             Dim request As New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request
             ' The enum is sent as its Integer value, so renumbering ItemType changes what is sent.
             request.Parameters.Add("typeId", CInt(typeId))
@@ -67,8 +67,8 @@ Namespace Model.Providers.WebService
                 Return Nothing
             End If
 
-            Dim toReturn As New DataTypes.GartaNiaObjectList(Of Model.CustomSendTo)
-            Return DataTypes.GartaNiaObjectList(Of Model.CustomSendTo).FromXmlString(Provider.CustomSendTo, response.ToString)
+            Dim toReturn As New GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.CustomSendTo)
+            Return GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.CustomSendTo).FromXmlString(Provider.CustomSendTo, response.ToString)
         End Function
 
         Public Overrides Function Save(customSendTo As Model.CustomSendTo) As Integer
@@ -85,7 +85,7 @@ Namespace Model.Providers.WebService
         ''' No parameters are sent, including no user id. The reply holds lists grouped by ItemType
         ''' and is parsed by FromXmlStringNew, which takes the provider as its second argument.
         ''' </summary>
-        Public Overrides Function LoadAllByCurrentUserId() As DataTypes.GartaNiaDictionary(Of Model.CustomSendTo.ItemType, DataTypes.GartaNiaObjectList(Of Model.CustomSendTo))
+        Public Overrides Function LoadAllByCurrentUserId() As DataTypes.GartaNiaDictionary(Of Model.CustomSendTo.ItemType, GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.CustomSendTo))
             Dim request As New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request
 
             Dim response = WebServiceProvider.Execute(Job.CustomSendTo_Command_LoadAllByCurrentUserId, request)
@@ -94,7 +94,7 @@ Namespace Model.Providers.WebService
                 Return Nothing
             End If
 
-            Return DataTypes.GartaNiaDictionary(Of Model.CustomSendTo.ItemType, DataTypes.GartaNiaObjectList(Of Model.CustomSendTo)).FromXmlStringNew(response.ToString, Provider)
+            Return DataTypes.GartaNiaDictionary(Of Model.CustomSendTo.ItemType, GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.CustomSendTo)).FromXmlStringNew(response.ToString, Provider)
 
         End Function
     End Class

@@ -26,7 +26,7 @@ Namespace Model.Providers.WebService
         ''' <summary>
         ''' The flag is only passed on. The returned list is not filtered on the client.
         ''' </summary>
-        Public Overrides Function LoadAll(loadOnlyEnabledItems As Boolean) As DataTypes.GartaNiaObjectList(Of Model.CustomTimePeriod)
+        Public Overrides Function LoadAll(loadOnlyEnabledItems As Boolean) As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.CustomTimePeriod)
             Dim request As New Provider.Request
             request.Parameters.Add("loadOnlyEnabledItems", loadOnlyEnabledItems)
 
@@ -36,8 +36,8 @@ Namespace Model.Providers.WebService
                 Return Nothing
             End If
 
-            Dim toReturn As New DataTypes.GartaNiaObjectList(Of Model.CustomTimePeriod)
-            Return DataTypes.GartaNiaObjectList(Of Model.CustomTimePeriod).FromXmlString(Provider.CustomTimePeriod, response.ToString)
+            Dim toReturn As New GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.CustomTimePeriod)
+            Return GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.CustomTimePeriod).FromXmlString(Provider.CustomTimePeriod, response.ToString)
         End Function
 
         ''' <summary>

@@ -189,11 +189,11 @@ Namespace Model.Providers.WebService
 
     End Function
 
-    Public Overrides Function LoadByDocumentTypeId(documentTypeId As Integer) As Model.ModelObjects.GartaNiaObjectList(Of Model.DocumentStatus)
+    Public Overrides Function LoadByDocumentTypeId(documentTypeId As Integer) As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.DocumentStatus)
       Throw New NotImplementedException("LoadByDocumentTypeId")
     End Function
 
-    Public Overrides Function LoadByDocumentFlowTypeId(documentTypeId As Integer) As ModelObjects.GartaNiaObjectList(Of Model.DocumentStatus)
+    Public Overrides Function LoadByDocumentFlowTypeId(documentTypeId As Integer) As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.DocumentStatus)
       Throw New NotImplementedException("LoadByDocumentFlowTypeId")
     End Function
 #End Region

@@ -121,7 +121,7 @@ Namespace Model.Providers.WebService
     ''' <summary>
     ''' Returns a collection of records by document status property id
     ''' </summary>
-    Public Overrides Function LoadByDocumentStatusPropertyId(documentStatusPropertyId As GartaNia.Fundamentals.Enums.DocumentStatusProperty) As Model.ModelObjects.GartaNiaObjectList(Of Model.DocumentStatusPropertyDocumentStatus)
+    Public Overrides Function LoadByDocumentStatusPropertyId(documentStatusPropertyId As GartaNia.Fundamentals.Enums.DocumentStatusProperty) As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.DocumentStatusPropertyDocumentStatus)
 
       Dim result As GartaNiaObjectList(Of Model.DocumentStatusPropertyDocumentStatus)
 

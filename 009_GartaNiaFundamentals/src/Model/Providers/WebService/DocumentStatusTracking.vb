@@ -31,7 +31,7 @@ Namespace Model.Providers.WebService
 
 #Region "Functional methods"
 
-    Public Overrides Function LoadByDocumentId(ByVal DocumentId As Integer) As ModelObjects.GartaNiaObjectList(Of Model.DocumentStatusTracking)
+    Public Overrides Function LoadByDocumentId(ByVal DocumentId As Integer) As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.DocumentStatusTracking)
       Dim webServiceRequest As New Provider.Request
       Dim webServiceResponse As Provider.Response
       Dim resultList As GartaNiaObjectList(Of Model.DocumentStatusTracking)

@@ -408,8 +408,8 @@ Namespace Model.Providers.WebService
         ''' </summary>
         Public Overrides Function RestoreFromAutomaticDiscardingRecycleBin(folderId As Integer, Optional parentId As Integer = 0, Optional parentType As NodeType = NodeType.None) As Boolean
 
-            Dim request As New Model.Providers.Provider.Request
-            Dim response As Model.Providers.Provider.Response
+            Dim request As New Provider.Request
+            Dim response As Provider.Response
 
             request.Parameters.Add("folderId", folderId)
             If parentId <> 0 Then request.Parameters.Add("parentId", parentId)

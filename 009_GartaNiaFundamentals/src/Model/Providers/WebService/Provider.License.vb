@@ -54,7 +54,7 @@ Namespace Model.Providers.Webservice
 #End Region
 
 #Region " LoadByInstallationId "
-		Public Overrides Function LoadByInstallationId(installationId As Integer) As Fundamentals.GartaNiaObjectList(Of LicenseManager.License)
+		Public Overrides Function LoadByInstallationId(installationId As Integer) As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of LicenseManager.License)
 		End Function
 #End Region
 

@@ -45,7 +45,7 @@ Namespace Model.Providers.WebService
 		''' The whole search query is serialized into one parameter, so every filter is applied by
 		''' the server.
 		''' </summary>
-		Public Overrides Function LoadLog(searchQuery As Fundamentals.Model.Log.SearchQuery) As Fundamentals.GartaNiaObjectList(Of Fundamentals.Model.Log.LogEntry)
+		Public Overrides Function LoadLog(searchQuery As Fundamentals.Model.Log.SearchQuery) As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.Log.LogEntry)
 			Dim request As New Model.Providers.WebService.Provider.Request
 
 			request.Parameters.Add("searchQuery", searchQuery.ToXmlString)
@@ -55,9 +55,9 @@ Namespace Model.Providers.WebService
 			If response.ServerReturnedNull Then
 				Return Nothing
 			Else
-				Dim logEntries As New Fundamentals.GartaNiaObjectList(Of Fundamentals.Model.Log.LogEntry)
+				Dim logEntries As New GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.Log.LogEntry)
 
-				Return Fundamentals.GartaNiaObjectList(Of Fundamentals.Model.Log.LogEntry).FromXmlString(Provider.LogEntry, response.ToString)
+				Return GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.Log.LogEntry).FromXmlString(Provider.LogEntry, response.ToString)
 			End If
 
 		End Function
@@ -99,7 +99,7 @@ Namespace Model.Providers.WebService
             WebServiceProvider.Execute(Job.UpdateLogEntry, request)
         End Function
 
-        Public Overrides Function LoadBySubscriptionId(subscriptionId As Integer, loadOwnRecords As Boolean) As Fundamentals.GartaNiaObjectList(Of Fundamentals.Model.Log.LogEntry)
+        Public Overrides Function LoadBySubscriptionId(subscriptionId As Integer, loadOwnRecords As Boolean) As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.Log.LogEntry)
             Dim request As New Model.Providers.WebService.Provider.Request()
 
             request.Parameters.Add("subscriptionId", subscriptionId)
@@ -111,12 +111,12 @@ Namespace Model.Providers.WebService
             ' A null reply gives Nothing, not an empty list.
             If response.ServerReturnedNull Then Return Nothing
 
-            Dim records As New Fundamentals.GartaNiaObjectList(Of Fundamentals.Model.Log.LogEntry)
+            Dim records As New GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.Log.LogEntry)
 
-            Return Fundamentals.GartaNiaObjectList(Of Fundamentals.Model.Log.LogEntry).FromXmlString(Provider.LogEntry, response.ToString)
+            Return GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.Log.LogEntry).FromXmlString(Provider.LogEntry, response.ToString)
         End Function
 
-        Public Overrides Function LoadUnsent(subscriptionUserId As Integer) As Fundamentals.GartaNiaObjectList(Of Fundamentals.Model.Log.LogEntry)
+        Public Overrides Function LoadUnsent(subscriptionUserId As Integer) As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.Log.LogEntry)
             Dim request As New Model.Providers.WebService.Provider.Request
 
             request.Parameters.Add("subscriptionUserId", subscriptionUserId)
@@ -126,9 +126,9 @@ Namespace Model.Providers.WebService
             If response.ServerReturnedNull Then
                 Return Nothing
             Else
-                Dim log As New Fundamentals.GartaNiaObjectList(Of Fundamentals.Model.Log.LogEntry)
+                Dim log As New GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.Log.LogEntry)
 
-                Return Fundamentals.GartaNiaObjectList(Of Fundamentals.Model.Log.LogEntry).FromXmlString(Provider.LogEntry, response.ToString)
+                Return GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.Log.LogEntry).FromXmlString(Provider.LogEntry, response.ToString)
             End If
         End Function
 
@@ -136,7 +136,7 @@ Namespace Model.Providers.WebService
         ''' The web service provider does not support this call. Callers get
         ''' NotImplementedException.
         ''' </summary>
-        Public Overrides Function LoadNextLogEntries(currentLogEntryId As Integer) As Fundamentals.GartaNiaObjectList(Of Fundamentals.Model.Log.LogEntry)
+        Public Overrides Function LoadNextLogEntries(currentLogEntryId As Integer) As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.Log.LogEntry)
             Throw New NotImplementedException("LoadNextLogEntries")
         End Function
 

@@ -134,7 +134,7 @@ Public Class Report
 #Region " LoadByType "
         ''' <param name="typeId">The typeid</param>
         ''' <param name="tableId">The tableid</param>
-        Public Overrides Function LoadByType(ByVal typeId As Integer, ByVal tableId As TableId, ByVal checkPermissions As Boolean) As Fundamentals.GartaNiaObjectList(Of Model.LicenseManager.Reporting.Report)
+        Public Overrides Function LoadByType(ByVal typeId As Integer, ByVal tableId As TableId, ByVal checkPermissions As Boolean) As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.LicenseManager.Reporting.Report)
 
             Dim request As New WebService.Provider.Request
 
@@ -148,7 +148,7 @@ Public Class Report
                 Return Nothing
             End If
 
-            Return Fundamentals.GartaNiaObjectList(Of Model.LicenseManager.Reporting.Report).FromXmlString(Provider.Report, response.ToString)
+            Return GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.LicenseManager.Reporting.Report).FromXmlString(Provider.Report, response.ToString)
 
         End Function
 #End Region
@@ -165,10 +165,10 @@ Public Class Report
 
 #Region " LoadReportHeaders "
 
-		Public Overloads Overrides Function LoadReportHeaders(installationId As Integer, version As String) As Fundamentals.GartaNiaObjectList(Of Model.LicenseManager.Reporting.Report)
+		Public Overloads Overrides Function LoadReportHeaders(installationId As Integer, version As String) As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.LicenseManager.Reporting.Report)
 		End Function
 
-		Public Overloads Overrides Function LoadReportHeaders(customerName As String, encryptedDatabaseNameHash() As Byte, version As String) As Fundamentals.GartaNiaObjectList(Of Model.LicenseManager.Reporting.Report)
+		Public Overloads Overrides Function LoadReportHeaders(customerName As String, encryptedDatabaseNameHash() As Byte, version As String) As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.LicenseManager.Reporting.Report)
 		End Function
 
 #End Region
@@ -178,7 +178,7 @@ Public Class Report
 		''' The parameter list travels as one XML string. The report id key is "report_id", not
 		''' "reportId" as in the other report jobs, and it must match the name the server reads.
 		''' </summary>
-		Public Overrides Function GenerateAndSave(ByVal report_id As Integer, parameters As Fundamentals.GartaNiaObjectList(Of Model.LicenseManager.Reporting.ReportParameter)) As String
+		Public Overrides Function GenerateAndSave(ByVal report_id As Integer, parameters As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.LicenseManager.Reporting.ReportParameter)) As String
             Dim request As New WebService.Provider.Request
 
             request.Parameters.Add("report_id", report_id)

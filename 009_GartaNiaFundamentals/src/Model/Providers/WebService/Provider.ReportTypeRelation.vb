@@ -28,7 +28,7 @@ Public Class ReportTypeRelation
 #End Region
 
 #Region " LoadByReportId "
-		Public Overrides Function LoadByReportId(ByVal reportId As Integer) As Fundamentals.GartaNiaObjectList(Of Model.LicenseManager.Reporting.ReportTypeRelation)
+		Public Overrides Function LoadByReportId(ByVal reportId As Integer) As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.LicenseManager.Reporting.ReportTypeRelation)
 
             Dim request As New WebService.Provider.Request
 
@@ -40,7 +40,7 @@ Public Class ReportTypeRelation
             If response.ServerReturnedNull Then
                 Return Nothing
             Else
-                Return Fundamentals.GartaNiaObjectList(Of Model.LicenseManager.Reporting.ReportTypeRelation).FromXmlString(Provider.ReportTypeRelation, response.ToString)
+                Return GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.LicenseManager.Reporting.ReportTypeRelation).FromXmlString(Provider.ReportTypeRelation, response.ToString)
             End If
         End Function
 #End Region
@@ -50,7 +50,7 @@ Public Class ReportTypeRelation
 		''' The whole relation list is sent in one job together with reportId and tableId, so all
 		''' relations for that report and table reach the server in a single request.
 		''' </summary>
-		Public Overloads Overrides Sub Save(ByVal reportId As Integer, ByVal tableId As Enums.TableId, ByVal reportTypeRelations As Fundamentals.GartaNiaObjectList(Of Model.LicenseManager.Reporting.ReportTypeRelation))
+		Public Overloads Overrides Sub Save(ByVal reportId As Integer, ByVal tableId As Enums.TableId, ByVal reportTypeRelations As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.LicenseManager.Reporting.ReportTypeRelation))
             Dim request As New WebService.Provider.Request
 
             request.Parameters.Add("reportTypeRelationList", reportTypeRelations.ToXmlString)

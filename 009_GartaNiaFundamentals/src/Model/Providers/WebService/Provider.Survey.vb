@@ -29,7 +29,7 @@ Public Class Survey
 #End Region
 
 #Region " LoadAll "
-		Public Overrides Function LoadAll() As Fundamentals.GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.Survey)
+		Public Overrides Function LoadAll() As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.Survey)
 			Throw New NotImplementedException
 		End Function
 #End Region

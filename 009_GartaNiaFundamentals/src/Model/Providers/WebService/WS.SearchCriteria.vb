@@ -127,7 +127,7 @@ Namespace Model.Providers.WebService
             End If
         End Function
 
-        Public Overrides Function LoadByType(searchCriteriaType As Integer) As Common.GartaNiaObjectList(Of Model.SearchCriteria)
+        Public Overrides Function LoadByType(searchCriteriaType As Integer) As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.SearchCriteria)
             Dim request = New Provider.Request
             request.Parameters.Add("searchCriteriaType", searchCriteriaType)
 

@@ -45,7 +45,7 @@ Namespace Model.Providers.Webservice
         ''' <summary>
         ''' searchString is sent as given. Matching is done on the server.
         ''' </summary>
-        Public Overrides Function Search(searchString As String) As Common.GartaNiaObjectList(Of Model.SearchResultView)
+        Public Overrides Function Search(searchString As String) As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.SearchResultView)
             Dim Request As New Provider.Request
             Request.Parameters.Add("searchString", searchString)
             Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.SearchResultView_Search, Request)
@@ -60,7 +60,7 @@ Namespace Model.Providers.Webservice
         ''' <summary>
         ''' The user id is passed explicitly here, not taken from the provider's current user.
         ''' </summary>
-        Public Overrides Function LoadSearchResultViewsForUser(userId As Integer) As Common.GartaNiaObjectList(Of Model.SearchResultView)
+        Public Overrides Function LoadSearchResultViewsForUser(userId As Integer) As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.SearchResultView)
             Dim Request As New Provider.Request
             Request.Parameters.Add("userId", userId)
             Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.SearchResultView_LoadSearchResultViewsForUser, Request)
@@ -88,7 +88,7 @@ Namespace Model.Providers.Webservice
         ''' <summary>
         ''' The request carries no parameters. A null reply gives Nothing, not an empty list.
         ''' </summary>
-        Public Overrides Function LoadAll() As Common.GartaNiaObjectList(Of Model.SearchResultView)
+        Public Overrides Function LoadAll() As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.SearchResultView)
             Dim Request As New Provider.Request
             Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.SearchResultView_LoadAll, Request)
             If response.ServerReturnedNull Then

@@ -750,8 +750,8 @@ Namespace Model.Providers.Database.Agenda
     ''' Returns every committee AgendaCommittee_LoadAll gives back, in the order the rows arrive.
     ''' With no rows it returns an empty list, not Nothing.
     ''' </summary>
-    Public Overrides Function LoadAll() As Common.GartaNiaObjectList(Of Model.Agenda.Committee)
-      Dim list As New Common.GartaNiaObjectList(Of Model.Agenda.Committee)
+    Public Overrides Function LoadAll() As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.Agenda.Committee)
+      Dim list As New GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.Agenda.Committee)
       Dim reader As CommitteeLoadById
 
       Try
@@ -854,8 +854,8 @@ Namespace Model.Providers.Database.Agenda
 
 #Region "LoadAllAllowed"
 
-    Public Overrides Function LoadAllAllowed() As Common.GartaNiaObjectList(Of Model.Agenda.Committee)
-      Dim list As Common.GartaNiaObjectList(Of Model.Agenda.Committee)
+    Public Overrides Function LoadAllAllowed() As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.Agenda.Committee)
+      Dim list As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.Agenda.Committee)
 
       Return list
     End Function

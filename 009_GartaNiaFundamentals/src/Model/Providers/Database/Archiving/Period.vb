@@ -148,7 +148,7 @@ Namespace Model.Providers.Database.Archiving
         ''' Each call opens a fresh connection through PeriodLoadActive_DR, and the reader is closed
         ''' before the list is returned.
         ''' </summary>
-        Public Overrides Function LoadActivePeriod() As Fundamentals.GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Archiving.Period)
+        Public Overrides Function LoadActivePeriod() As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Archiving.Period)
             Dim period As GartaNia.Fundamentals.Model.Archiving.Period
             Dim periodList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Archiving.Period)
             Dim dr As PeriodLoadActive
@@ -266,7 +266,7 @@ Namespace Model.Providers.Database.Archiving
         ''' The period id goes to Period_LoadStatistics. Every row it returns becomes its own Period
         ''' in the list.
         ''' </summary>
-        Public Overrides Function LoadAllStatistics(ByVal periodId As Integer) As Fundamentals.GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Archiving.Period)
+        Public Overrides Function LoadAllStatistics(ByVal periodId As Integer) As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Archiving.Period)
             Dim period As GartaNia.Fundamentals.Model.Archiving.Period
             Dim periodList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Archiving.Period)
             Dim dr As PeriodLoadStatistics
@@ -319,7 +319,7 @@ Namespace Model.Providers.Database.Archiving
         ''' This returns every period Period_LoadAll yields, with Converted filled in. The list is
         ''' empty when there are none.
         ''' </summary>
-        Public Overrides Function LoadAll() As Fundamentals.GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Archiving.Period)
+        Public Overrides Function LoadAll() As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Archiving.Period)
             Dim period As GartaNia.Fundamentals.Model.Archiving.Period
             Dim periodList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Archiving.Period)
             Dim dr As PeriodLoadAll

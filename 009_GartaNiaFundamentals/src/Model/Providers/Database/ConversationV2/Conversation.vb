@@ -363,7 +363,7 @@ Namespace Model.Providers.Database.ConversationV2
         ''' column named in GetOrdinal.
         ''' </summary>
         Private Class ConversationLoad
-            Inherits GartaNia.Fundamentals.Model.Providers.Provider.StoredProcedureWrapperBase
+            Inherits GartaNia.Fundamentals.Model.Providers.Database.Provider.StoredProcedureWrapperBase
 
             Public Sub New(ByVal dataReader As SqlDataReader)
                 MyBase.New(dataReader)

@@ -12,7 +12,7 @@ Namespace Model.Providers.Database.Explorers
   Public Class ExplorerCellFormattingRule
     Inherits Providers.Explorers.ExplorerCellFormattingRule
 
-    Public Sub New(ByVal provider As Providers.Provider)
+    Public Sub New(ByVal provider As GartaNia.Fundamentals.Model.Provider)
       MyBase.New(provider)
     End Sub
 
@@ -170,7 +170,7 @@ Namespace Model.Providers.Database.Explorers
     End Function
 
     Private Class LoadByExplorerColumnDescriptorIdDR
-      Inherits Providers.Provider.StoredProcedureWrapperBase
+      Inherits GartaNia.Fundamentals.Model.Providers.Database.Provider.StoredProcedureWrapperBase
 
       ''' <summary>
       ''' These fields hold column positions, not values, which is why the string columns are also
@@ -236,7 +236,7 @@ Namespace Model.Providers.Database.Explorers
     ''' ParentId and ParentNodeType.
     ''' </summary>
     Private Class LoadByParentDR
-      Inherits Providers.Provider.StoredProcedureWrapperBase
+      Inherits GartaNia.Fundamentals.Model.Providers.Database.Provider.StoredProcedureWrapperBase
 
       Private _ExplorerCellFormattingRuleId As Integer
       Private _ParentId As Integer

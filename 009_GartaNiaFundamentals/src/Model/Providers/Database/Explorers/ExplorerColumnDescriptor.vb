@@ -12,7 +12,7 @@ Namespace Model.Providers.Database.Explorers
   Public Class ExplorerColumnDescriptor
     Inherits Providers.Explorers.ExplorerColumnDescriptor
 
-    Public Sub New(ByVal provider As Providers.Provider)
+    Public Sub New(ByVal provider As GartaNia.Fundamentals.Model.Provider)
       MyBase.New(provider)
     End Sub
 
@@ -240,7 +240,7 @@ Namespace Model.Providers.Database.Explorers
     ''' values.
     ''' </summary>
     Private Class LoadByExplorerViewIdDR
-      Inherits Providers.Provider.StoredProcedureWrapperBase
+      Inherits GartaNia.Fundamentals.Model.Providers.Database.Provider.StoredProcedureWrapperBase
 
       Private _ExplorerColumnDescriptorId As Integer
       Private _ExplorerViewId As Integer

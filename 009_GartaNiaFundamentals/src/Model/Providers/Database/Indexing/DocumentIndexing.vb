@@ -240,7 +240,7 @@ Public Class DocumentIndexing
 	''' fields.
 	''' </summary>
 	Private Class ImagesToIndex
-		Inherits StoredProcedureWrapperBase
+		Inherits Provider.StoredProcedureWrapperBase
 
 		Public Sub New(dataReader As SqlClient.SQLDataReader)
 			MyBase.New(dataReader)
@@ -289,7 +289,7 @@ Public Class DocumentIndexing
 	End Class
 
 	Private Class DocumentsToIndex
-		Inherits StoredProcedureWrapperBase
+		Inherits Provider.StoredProcedureWrapperBase
 
 		Public Sub New(dataReader As SqlClient.SQLDataReader)
 			MyBase.New(dataReader)
@@ -349,7 +349,7 @@ Public Class DocumentIndexing
 	End Class
 
 	Private Class DocumentsToIndexPhase2
-		Inherits StoredProcedureWrapperBase
+		Inherits Provider.StoredProcedureWrapperBase
 
 		Public Sub New(dataReader As SqlClient.SQLDataReader)
 			MyBase.New(dataReader)
@@ -380,7 +380,7 @@ Public Class DocumentIndexing
 	''' Wrapper for Document_ImagesToIndexPhase2, which only needs the DocumentId column.
 	''' </summary>
 	Private Class ImagesToIndexPhase2
-		Inherits StoredProcedureWrapperBase
+		Inherits Provider.StoredProcedureWrapperBase
 
 		Public Sub New(dataReader As SqlClient.SQLDataReader)
 			MyBase.New(dataReader)

@@ -65,7 +65,7 @@ Public Class Country
     ''' The Int32 fields hold column positions found by name, not the countries' values.
     ''' </summary>
     Private Class CountryLoadAll
-        Inherits StoredProcedureWrapperBase
+        Inherits Provider.StoredProcedureWrapperBase
 
         Private _CountryId As Int32
         Private _CountryName As Int32

@@ -8,7 +8,7 @@ Public Class FieldEnumValue
 
 #Region "Constructors"
 
-	Public Sub New(provider As Model.Providers.Provider)
+	Public Sub New(provider As GartaNia.Fundamentals.Model.Provider)
 		MyBase.New(provider)
 
 	End Sub

@@ -110,9 +110,9 @@ Public Class WebSubscribedAction
     ''' <summary>
     ''' Always returns a list, which is empty when the procedure returns no rows.
     ''' </summary>
-    Public Overrides Function LoadAvailable() As Fundamentals.GartaNiaObjectList(Of Fundamentals.Model.Web.WebSubscribedAction)
+    Public Overrides Function LoadAvailable() As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.Web.WebSubscribedAction)
 
-        Dim list As New Fundamentals.GartaNiaObjectList(Of Fundamentals.Model.Web.WebSubscribedAction)
+        Dim list As New GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.Web.WebSubscribedAction)
 
         Dim dr As WebSubscribedActionListLoadAvailable = Nothing
         Try

@@ -130,9 +130,9 @@ Public Class WebTrustedSite
     ''' <summary>
     ''' Always returns a list, which is empty when there are no trusted sites.
     ''' </summary>
-    Public Overrides Function LoadAll() As Fundamentals.GartaNiaObjectList(Of Fundamentals.Model.Web.WebTrustedSite)
+    Public Overrides Function LoadAll() As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.Web.WebTrustedSite)
 
-        Dim list As New Fundamentals.GartaNiaObjectList(Of Fundamentals.Model.Web.WebTrustedSite)
+        Dim list As New GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.Web.WebTrustedSite)
 
         Dim dr As WebTrustedSiteLoadAll = Nothing
         Try

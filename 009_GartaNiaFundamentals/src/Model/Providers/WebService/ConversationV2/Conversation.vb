@@ -48,7 +48,7 @@ Namespace Model.Providers.WebService.ConversationV2
         ''' When parsing fails, the error is logged and an empty list is returned. The caller
         ''' therefore sees the same result as when there are no conversations.
         ''' </summary>
-        Public Overrides Function LoadByParent(recordId As Integer, tableId As Enums.TableId) As DataTypes.GartaNiaObjectList(Of Model.ConversationV2.Conversation)
+        Public Overrides Function LoadByParent(recordId As Integer, tableId As Enums.TableId) As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.ConversationV2.Conversation)
             Dim request As New Model.Providers.WebService.Provider.Request
             request.Parameters.Add("recordId", recordId)
             request.Parameters.Add("tableId", tableId)
@@ -56,9 +56,9 @@ Namespace Model.Providers.WebService.ConversationV2
             If response.ServerReturnedNull Then
                 Return Nothing
             End If
-            Dim toReturn As New DataTypes.GartaNiaObjectList(Of Model.ConversationV2.Conversation)
+            Dim toReturn As New GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.ConversationV2.Conversation)
             Try
-                toReturn = DataTypes.GartaNiaObjectList(Of Model.ConversationV2.Conversation).FromXmlString(Provider.ConversationV2, response.ToString)
+                toReturn = GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.ConversationV2.Conversation).FromXmlString(Provider.ConversationV2, response.ToString)
             Catch ex As Exception
                 ' This inner Try stops an exception thrown while logging from replacing the
                 ' empty-list result.
@@ -79,7 +79,7 @@ Namespace Model.Providers.WebService.ConversationV2
         ''' the feedback part when one is present. Otherwise it is left as passed in, unless a parse
         ''' failure creates it.
         ''' </summary>
-        Public Overrides Function LoadByParentAndPaging(recordId As Integer, tableId As Enums.TableId, amountPerPage As Integer, previousLoadedPageMinDate As Date, ByRef conversationLoadingInfo As Model.ConversationV2.ConversationLoadingInfo) As DataTypes.GartaNiaObjectList(Of Model.ConversationV2.Conversation)
+        Public Overrides Function LoadByParentAndPaging(recordId As Integer, tableId As Enums.TableId, amountPerPage As Integer, previousLoadedPageMinDate As Date, ByRef conversationLoadingInfo As Model.ConversationV2.ConversationLoadingInfo) As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.ConversationV2.Conversation)
             Dim request As New Model.Providers.WebService.Provider.Request
             request.Parameters.Add("recordId", recordId)
             request.Parameters.Add("tableId", tableId)
@@ -104,11 +104,11 @@ Namespace Model.Providers.WebService.ConversationV2
                     Log.LogException.LogFromServer(Provider, ex, True)
                 End Try
             End If
-            Dim toReturn As New DataTypes.GartaNiaObjectList(Of Model.ConversationV2.Conversation)
+            Dim toReturn As New GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.ConversationV2.Conversation)
             ' A missing or null main part gives an empty list, not Nothing.
             If Not responseMainPart Is Nothing AndAlso responseMainPart.ServerReturnedNull = False Then
                 Try
-                    toReturn = DataTypes.GartaNiaObjectList(Of Model.ConversationV2.Conversation).FromXmlString(Provider.ConversationV2, responseMainPart.ToString)
+                    toReturn = GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.ConversationV2.Conversation).FromXmlString(Provider.ConversationV2, responseMainPart.ToString)
                 Catch ex As Exception
                     Try
                         ' The message has the same shape as in LoadByParent, which keeps the two

@@ -26,7 +26,7 @@ Namespace Model.Providers.WebService.CopyCutPaste
         ''' Sends the destination and the objects to paste, and turns the server's reply into a
         ''' list. Returns Nothing when the server returned null.
         ''' </summary>
-        Public Overrides Function Paste_Shortcut(destinationId As Integer, destinationType As Enums.NodeType, objectIdentList As DataTypes.GartaNiaObjectList(Of Model.CopyCutPaste.ObjectIdent)) As DataTypes.GartaNiaObjectList(Of Model.CopyCutPaste.ObjectIdent)
+        Public Overrides Function Paste_Shortcut(destinationId As Integer, destinationType As Enums.NodeType, objectIdentList As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.CopyCutPaste.ObjectIdent)) As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.CopyCutPaste.ObjectIdent)
             Dim request As New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request
             request.Parameters.Add("destinationId", destinationId)
             request.Parameters.Add("destinationType", destinationType)
@@ -39,10 +39,10 @@ Namespace Model.Providers.WebService.CopyCutPaste
                 Return Nothing
             End If
 
-            Dim listToReturn As New DataTypes.GartaNiaObjectList(Of Model.CopyCutPaste.ObjectIdent)
+            Dim listToReturn As New GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.CopyCutPaste.ObjectIdent)
             ' The reply text is read as an XML list. Provider.CopyCutPasteObjectIdent is passed to
             ' FromXmlString to build the items.
-            Return DataTypes.GartaNiaObjectList(Of Model.CopyCutPaste.ObjectIdent).FromXmlString(Provider.CopyCutPasteObjectIdent, response.ToString)
+            Return GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.CopyCutPaste.ObjectIdent).FromXmlString(Provider.CopyCutPasteObjectIdent, response.ToString)
         End Function
     End Class
 End Namespace

@@ -53,7 +53,7 @@ Namespace Model.Providers.Webservice.LetterMailing
 			WebServiceProvider.Execute(Job.DeleteLetterMailingListEntry, request)
 		End Sub
 
-		Public Overrides Function LoadByLetterMailingListId(ByVal letterMailingListId As Integer) As Fundamentals.GartaNiaObjectList(Of Model.LetterMailing.LetterMailingListEntry)
+		Public Overrides Function LoadByLetterMailingListId(ByVal letterMailingListId As Integer) As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.LetterMailing.LetterMailingListEntry)
 			Dim request As New Model.Providers.WebService.Provider.Request
 
 			request.Parameters.Add("letterMailingListId", letterMailingListId)
@@ -65,7 +65,7 @@ Namespace Model.Providers.Webservice.LetterMailing
 			If response.ServerReturnedNull Then
 				Return Nothing
 			Else
-				Return Fundamentals.GartaNiaObjectList(Of Model.LetterMailing.LetterMailingListEntry).FromXmlString(Provider.LetterMailingListEntry, response.ToString)
+				Return GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.LetterMailing.LetterMailingListEntry).FromXmlString(Provider.LetterMailingListEntry, response.ToString)
 			End If
 		End Function
 

@@ -9,7 +9,7 @@ Namespace Model.Providers.WebService.Web
 
 #Region " Construction "
 
-        Public Sub New(ByVal provider As GartaNia.Fundamentals.Provider)
+        Public Sub New(ByVal provider As GartaNia.Fundamentals.Model.Provider)
             MyBase.New(provider)
         End Sub
 
@@ -17,9 +17,9 @@ Namespace Model.Providers.WebService.Web
 
 #Region " Properties "
 
-        Public ReadOnly Property WebServiceProvider() As GartaNia.Fundamentals.Provider
+        Public ReadOnly Property WebServiceProvider() As GartaNia.Fundamentals.Model.Provider
             Get
-                Return CType(MyBase.Provider, GartaNia.Fundamentals.Provider)
+                Return CType(MyBase.Provider, GartaNia.Fundamentals.Model.Provider)
             End Get
         End Property
 

@@ -10,15 +10,15 @@ Namespace Model.Providers.WebService.Web
     Public Class WebFile
         Inherits Providers.Web.WebFile
 
-        Public Sub New(ByVal provider As GartaNia.Fundamentals.Provider)
+        Public Sub New(ByVal provider As GartaNia.Fundamentals.Model.Provider)
             MyBase.New(provider)
         End Sub
 
 #Region " Properties "
 
-        Public ReadOnly Property WebServiceProvider() As GartaNia.Fundamentals.Provider
+        Public ReadOnly Property WebServiceProvider() As GartaNia.Fundamentals.Model.Provider
             Get
-                Return CType(MyBase.Provider, GartaNia.Fundamentals.Provider)
+                Return CType(MyBase.Provider, GartaNia.Fundamentals.Model.Provider)
             End Get
         End Property
 

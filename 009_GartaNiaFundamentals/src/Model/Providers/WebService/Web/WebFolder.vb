@@ -13,7 +13,7 @@ Namespace Model.Providers.WebService.Web
 
 #Region " Construction "
 
-        Public Sub New(ByVal provider As GartaNia.Fundamentals.Provider)
+        Public Sub New(ByVal provider As GartaNia.Fundamentals.Model.Provider)
             MyBase.New(provider)
         End Sub
 
@@ -25,9 +25,9 @@ Namespace Model.Providers.WebService.Web
         ''' This is a typed view of the base provider. CType throws InvalidCastException if the base
         ''' holds a provider of any other type.
         ''' </summary>
-        Public ReadOnly Property WebServiceProvider() As GartaNia.Fundamentals.Provider
+        Public ReadOnly Property WebServiceProvider() As GartaNia.Fundamentals.Model.Provider
             Get
-                Return CType(MyBase.Provider, GartaNia.Fundamentals.Provider)
+                Return CType(MyBase.Provider, GartaNia.Fundamentals.Model.Provider)
             End Get
         End Property
 

@@ -37,7 +37,7 @@ Namespace Model.Providers.WebService.Web
             End If
         End Function
 
-        Public Overrides Function LoadAll() As Fundamentals.GartaNiaObjectList(Of Model.Web.WebSiteThemePopular)
+        Public Overrides Function LoadAll() As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.Web.WebSiteThemePopular)
             Dim request As New Provider.Request
             Dim response As Provider.Response = WebServiceProvider.Execute(Job.WebSiteThemePopularLoadAll, request)
             If response.ServerReturnedNull Then

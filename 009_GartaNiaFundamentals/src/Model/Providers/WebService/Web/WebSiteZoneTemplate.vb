@@ -33,7 +33,7 @@ Namespace Model.Providers.WebService.Web
             End If
         End Function
 
-        Public Overrides Function LoadAll() As Fundamentals.GartaNiaObjectList(Of Model.Web.WebSiteZoneTemplate)
+        Public Overrides Function LoadAll() As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.Web.WebSiteZoneTemplate)
             Dim request As New Provider.Request
             Dim response As Provider.Response = WebServiceProvider.Execute(Job.WebSiteZoneTemplateLoadAll, request)
             If response.ServerReturnedNull Then

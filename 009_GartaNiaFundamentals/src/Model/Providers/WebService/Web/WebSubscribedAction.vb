@@ -52,13 +52,13 @@ Namespace Model.Providers.WebService.Web
         ''' <summary>
         ''' A null reply gives Nothing rather than an empty list.
         ''' </summary>
-        Public Overrides Function LoadAvailable() As Fundamentals.GartaNiaObjectList(Of Model.Web.WebSubscribedAction)
+        Public Overrides Function LoadAvailable() As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.Web.WebSubscribedAction)
             Dim request As New Provider.Request
             Dim response As Provider.Response = WebServiceProvider.Execute(Job.WebSubscribedActionLoadAvailable, request)
             If response.ServerReturnedNull Then
                 Return Nothing
             Else
-                Return Fundamentals.GartaNiaObjectList(Of Model.Web.WebSubscribedAction).FromXmlString(Provider.WebSubscribedAction, response.ToString)
+                Return GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.Web.WebSubscribedAction).FromXmlString(Provider.WebSubscribedAction, response.ToString)
             End If
         End Function
 

@@ -25,7 +25,7 @@ Namespace Model.Providers.WebService.Web
             Throw New NotImplementedException
         End Function
 
-        Public Overrides Function LoadAll() As Fundamentals.GartaNiaObjectList(Of Model.Web.WebVisit)
+        Public Overrides Function LoadAll() As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.Web.WebVisit)
             Throw New NotImplementedException
         End Function
 

@@ -14,7 +14,7 @@ Namespace Workflow.ActivitiesV1.UITypeEditors.Common
         Public Sub New()
         End Sub
 
-        Public Sub New(id As Integer, title As String, location As String, sendType As Fundamentals.Enums.DocumentVersionSendType, image As Fundamentals.Enums.Images)
+        Public Sub New(id As Integer, title As String, location As String, sendType As Workflow.ActivitiesV1.DocumentVersionSendType, image As Fundamentals.Enums.Images)
             Me.Id = id
             Me.Title = title
             Me.Location = location
@@ -53,7 +53,7 @@ Namespace Workflow.ActivitiesV1.UITypeEditors.Common
         <DataMember()>
         <DefaultValue(0)>
         <XmlAttribute("SendType")>
-        Public Property SendType As Fundamentals.Enums.DocumentVersionSendType
+        Public Property SendType As Workflow.ActivitiesV1.DocumentVersionSendType
 #End Region
 
 #Region "Public Methods"

@@ -94,7 +94,7 @@ Namespace Workflow.ActivitiesV1.UITypeEditors.Common
                 w.Id = CInt(xmlNode.Attributes("id").Value)
                 w.Title = xmlNode.Attributes("title").Value
                 w.Location = xmlNode.Attributes("location").Value
-                w.SendType = CType(CInt(xmlNode.Attributes("sendType").Value), Fundamentals.Enums.DocumentVersionSendType)
+                w.SendType = CType(CInt(xmlNode.Attributes("sendType").Value), Workflow.ActivitiesV1.DocumentVersionSendType)
                 w.Image = CType(CInt(xmlNode.Attributes("image").Value), Fundamentals.Enums.Images)
 
                 list.Add(w)

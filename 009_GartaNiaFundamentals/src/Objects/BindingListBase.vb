@@ -1,0 +1,47 @@
+Imports System.Xml
+
+Namespace Objects
+  ''' <summary>
+  ''' Bindable list of ObjectBase items that saves to XML as one element named after the runtime
+  ''' list type, with one child element per item, and reads such an element back (each child into a
+  ''' new item through the item's FromXml). Written from the list classes that derive from it.
+  ''' </summary>
+  Public MustInherit Class BindingListBase(Of T As ObjectBase)
+    Inherits System.ComponentModel.BindingList(Of T)
+
+    Public Sub New()
+      MyBase.New()
+    End Sub
+
+    Public Overridable Function ToXml(ByVal parentElement As XmlElement) As XmlElement
+      Dim currentElement As XmlElement = parentElement.OwnerDocument.CreateElement(Me.GetType.Name)
+      parentElement.AppendChild(currentElement)
+      For Each item As T In Me
+        If item IsNot Nothing Then item.ToXml(currentElement)
+      Next
+      Return currentElement
+    End Function
+
+    ''' <summary>
+    ''' Adds one item per child element of currentElement. The element must carry the list's type
+    ''' name, as ObjectBase.FromXml demands for single objects.
+    ''' </summary>
+    Public Overridable Sub FromXml(ByVal currentElement As XmlElement)
+      If currentElement Is Nothing Then
+        Throw New ArgumentNullException("currentElement", String.Format("Class {0}", Me.GetType.ToString))
+      End If
+      If currentElement.Name <> Me.GetType.Name Then
+        Throw New Exception(String.Format("The object {0} was called with a xml element that was not valid", Me.GetType.Name))
+      End If
+      For Each child As XmlNode In currentElement.ChildNodes
+        Dim childElement As XmlElement = TryCast(child, XmlElement)
+        If childElement IsNot Nothing Then
+          Dim item As T = CType(Activator.CreateInstance(GetType(T)), T)
+          item.FromXml(childElement)
+          Me.Add(item)
+        End If
+      Next
+    End Sub
+
+  End Class
+End Namespace

@@ -1,0 +1,449 @@
+' Stand-in for the item-hosting controls of DevComponents.DotNetBar: Bar, RibbonBar, ItemPanel,
+' ContextMenuBar, RibbonControl with RibbonTabItem/RibbonPanel, and the docking classes.
+' They lay out the plain controls that their items build, in a FlowLayoutPanel.
+Namespace DevComponents.DotNetBar
+
+    ''' <summary>A control that shows a row (or column) of items.</summary>
+    <ToolboxItem(False)>
+    Public Class ItemControl
+        Inherits FlowLayoutPanel
+        Implements IItemHost
+
+        Private ReadOnly _items As SubItemsCollection
+
+        Public Sub New()
+            _items = New SubItemsCollection(Me)
+            AddHandler _items.Changed, Sub(s, e) RecalcLayout()
+            WrapContents = False
+        End Sub
+
+        Public ReadOnly Property Items As SubItemsCollection Implements IItemHost.Items
+            Get
+                Return _items
+            End Get
+        End Property
+
+        Public Property Style As eDotNetBarStyle
+        Public Property LicenseKey As String = ""
+        Public Property AntiAlias As Boolean
+        Public Property ContainerControlProcessDialogKey As Boolean
+        Public Property DragDropSupport As Boolean
+        Public Property BackgroundStyle As New ElementStyle
+        Public Property ColorScheme As New ColorScheme
+        Public Property ItemSpacing As Integer
+        Public Property ThemeAware As Boolean
+
+        Public Overridable Property LayoutOrientation As eOrientation
+            Get
+                Return If(FlowDirection = FlowDirection.TopDown, eOrientation.Vertical, eOrientation.Horizontal)
+            End Get
+            Set(value As eOrientation)
+                FlowDirection = If(value = eOrientation.Vertical, FlowDirection.TopDown, FlowDirection.LeftToRight)
+            End Set
+        End Property
+
+        ''' <summary>Re-creates the item views after items changed.</summary>
+        Public Overridable Sub RecalcLayout()
+            ItemHost.Fill(Me, _items)
+        End Sub
+
+        Public Function GetItem(name As String) As BaseItem
+            Return FindItem(_items, name)
+        End Function
+
+        Friend Shared Function FindItem(items As IEnumerable(Of BaseItem), name As String) As BaseItem
+            For Each i In items
+                If i Is Nothing Then Continue For
+                If i.Name = name Then Return i
+                Dim s = FindItem(i.SubItems, name)
+                If s IsNot Nothing Then Return s
+            Next
+            Return Nothing
+        End Function
+    End Class
+
+    ''' <summary>A tool bar, status bar or dock bar.</summary>
+    Public Class Bar
+        Inherits ItemControl
+
+        Public Event BeforeCustomizeMenuPopup As EventHandler
+        Public Event DockTabChange As EventHandler
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(text As String)
+            Me.Text = text
+        End Sub
+
+        Public Property AutoSyncBarCaption As Boolean
+        Public Property BarType As eBarType
+        Public Property CloseSingleTab As Boolean
+        Public Property DockOffset As Integer
+        Public Property DockSide As eDockSide
+        Public Property DockLine As Integer
+        Public Property GrabHandleStyle As eGrabHandleStyle
+        Public Property IsMaximized As Boolean
+        Public Property LayoutType As eLayoutType
+        Public Property Stretch As Boolean
+        Public Property PaddingLeft As Integer
+        Public Property PaddingRight As Integer
+        Public Property PaddingTop As Integer
+        Public Property PaddingBottom As Integer
+        Public Property CanHide As Boolean
+        Public Property CanDockDocument As Boolean
+        Public Property RoundCorners As Boolean
+        Public Property SelectedDockTab As Integer
+    End Class
+
+    ''' <summary>A bar holding the context menus of a form; its items show as pop-up menus.</summary>
+    Public Class ContextMenuBar
+        Inherits Bar
+
+        Public Sub New()
+            Visible = False
+        End Sub
+
+        Public Sub New(container As IContainer)
+            Me.New()
+            container.Add(Me)
+        End Sub
+
+        Public Sub SetContextMenuEx(control As Control, item As BaseItem)
+            Dim p = TryCast(item, PopupItem)
+            If control Is Nothing Then Return
+            If p Is Nothing Then
+                control.ContextMenuStrip = Nothing
+                Return
+            End If
+            Dim cms As New ContextMenuStrip()
+            AddHandler cms.Opening, Sub(s, e)
+                                        e.Cancel = True
+                                        p.Popup(Cursor.Position)
+                                    End Sub
+            control.ContextMenuStrip = cms
+        End Sub
+
+        Public Function GetContextMenuEx(control As Control) As BaseItem
+            Return Nothing
+        End Function
+
+        Public Overrides Sub RecalcLayout()
+        End Sub
+    End Class
+
+    ''' <summary>A group of ribbon items with a title.</summary>
+    Public Class RibbonBar
+        Inherits ItemControl
+
+        Public Property AutoOverflowEnabled As Boolean
+        Public Property BackgroundMouseOverStyle As New ElementStyle
+        Public Property TitleStyle As New ElementStyle
+        Public Property TitleStyleMouseOver As New ElementStyle
+        Public Property TitleVisible As Boolean = True
+        Public Property ResizeItemsToFit As Boolean
+        Public Property HorizontalItemAlignment As eHorizontalItemsAlignment
+        Public Property VerticalItemAlignment As eVerticalItemsAlignment
+        Public Property OverflowButtonImage As Image
+    End Class
+
+    ''' <summary>A panel of items.</summary>
+    Public Class ItemPanel
+        Inherits ItemControl
+
+        Public Property MultiLine As Boolean
+        Public Property ReserveLeftSpace As Boolean
+    End Class
+
+    ''' <summary>A ribbon tab; selecting it shows its panel.</summary>
+    Public Class RibbonTabItem
+        Inherits ButtonItem
+
+        Private _panel As RibbonPanel
+
+        Public Sub New()
+            AutoCheckOnClick = False
+        End Sub
+
+        Public Property Group As Object
+        Public Property ColorTable2 As Object
+
+        Public Property Panel As RibbonPanel
+            Get
+                Return _panel
+            End Get
+            Set(value As RibbonPanel)
+                _panel = value
+                If value IsNot Nothing Then value.RibbonTabItem = Me
+            End Set
+        End Property
+
+        Public Sub [Select]()
+            Checked = True
+        End Sub
+
+        Protected Overrides Sub OnClick(e As EventArgs)
+            Checked = True
+            MyBase.OnClick(e)
+        End Sub
+    End Class
+
+    ''' <summary>The panel shown by a ribbon tab.</summary>
+    Public Class RibbonPanel
+        Inherits PanelControl
+
+        Public Property RibbonTabItem As RibbonTabItem
+    End Class
+
+    ''' <summary>A ribbon: a strip of tabs, the quick access items and the panel of the selected tab.</summary>
+    Public Class RibbonControl
+        Inherits ContainerControl
+        Implements IItemHost
+
+        Private ReadOnly _strip As New FlowLayoutPanel With {.Dock = DockStyle.Top, .AutoSize = True, .WrapContents = False}
+        Private ReadOnly _items As SubItemsCollection
+        Private ReadOnly _qat As SubItemsCollection
+        Private _selected As RibbonTabItem
+
+        Public Event SelectedRibbonTabChanged As EventHandler
+        Public Event BeforeRibbonPanelPopup As CancelEventHandler
+        Public Event RibbonCustomize As EventHandler(Of RibbonCustomizeEventArgs)
+        Public Event ExpandedChanged As EventHandler
+
+        Public Sub New()
+            _items = New SubItemsCollection(Me)
+            _qat = New SubItemsCollection(Me)
+            AddHandler _items.Changed, Sub(s, e) RebuildStrip()
+            AddHandler _qat.Changed, Sub(s, e) RebuildStrip()
+            Controls.Add(_strip)
+        End Sub
+
+        Public ReadOnly Property Items As SubItemsCollection Implements IItemHost.Items
+            Get
+                Return _items
+            End Get
+        End Property
+
+        Public ReadOnly Property QuickToolbarItems As SubItemsCollection
+            Get
+                Return _qat
+            End Get
+        End Property
+
+        Public Property Style As eDotNetBarStyle
+        Public Property BackgroundStyle As New ElementStyle
+        Public Property CaptionVisible As Boolean
+        Public Property EnableQatPlacement As Boolean
+        Public Property KeyTipsFont As Font
+        Public Property SystemText As New RibbonLocalization
+        Public Property TabGroupHeight As Integer
+        Public Property UseCustomizeDialog As Boolean
+        Public Property CanCustomize As Boolean
+        Public Property AutoExpand As Boolean = True
+        Public Property Expanded As Boolean = True
+        Public Property MdiSystemItemVisible As Boolean
+        Public Property LicenseKey As String = ""
+
+        Public ReadOnly Property RibbonStrip As FlowLayoutPanel
+            Get
+                Return _strip
+            End Get
+        End Property
+
+        Public Property SelectedRibbonTabItem As RibbonTabItem
+            Get
+                Return _selected
+            End Get
+            Set(value As RibbonTabItem)
+                If value Is Nothing OrElse value Is _selected Then Return
+                value.Checked = True
+            End Set
+        End Property
+
+        Private Sub RebuildStrip()
+            For Each i In _items.Concat(_qat)
+                Dim t = TryCast(i, RibbonTabItem)
+                If t IsNot Nothing Then
+                    RemoveHandler t.CheckedChanged, AddressOf TabCheckedChanged
+                    AddHandler t.CheckedChanged, AddressOf TabCheckedChanged
+                    If t.Checked AndAlso _selected Is Nothing Then TabCheckedChanged(t, EventArgs.Empty)
+                End If
+            Next
+            Dim all As New SubItemsCollection(Nothing)
+            For Each i In _qat.Concat(_items)
+                all.Add(i)
+            Next
+            ItemHost.Fill(_strip, all)
+            If _selected Is Nothing Then
+                Dim first = _items.OfType(Of RibbonTabItem)().FirstOrDefault(Function(t) t.Visible)
+                If first IsNot Nothing Then first.Checked = True
+            End If
+        End Sub
+
+        Private Sub TabCheckedChanged(sender As Object, e As EventArgs)
+            Dim t = DirectCast(sender, RibbonTabItem)
+            If Not t.Checked Then Return
+            _selected = t
+            For Each other In _items.OfType(Of RibbonTabItem)()
+                If other IsNot t AndAlso other.Checked Then other.Checked = False
+            Next
+            For Each p In Controls.OfType(Of RibbonPanel)()
+                p.Visible = (p Is t.Panel)
+            Next
+            If t.Panel IsNot Nothing Then
+                t.Panel.Dock = DockStyle.Fill
+                t.Panel.BringToFront()
+            End If
+            RaiseEvent SelectedRibbonTabChanged(Me, EventArgs.Empty)
+        End Sub
+
+        Public Sub RecalcLayout()
+            RebuildStrip()
+        End Sub
+
+        Public Overrides Sub Refresh()
+            RebuildStrip()
+            MyBase.Refresh()
+        End Sub
+
+        Protected Overrides Sub OnControlAdded(e As ControlEventArgs)
+            MyBase.OnControlAdded(e)
+            Dim p = TryCast(e.Control, RibbonPanel)
+            If p IsNot Nothing Then p.Visible = (_selected IsNot Nothing AndAlso _selected.Panel Is p)
+        End Sub
+    End Class
+
+    ''' <summary>Texts of the ribbon's own menus.</summary>
+    Public Class RibbonLocalization
+        Public Property MaximizeRibbonText As String = ""
+        Public Property MinimizeRibbonText As String = ""
+        Public Property QatAddItemText As String = ""
+        Public Property QatCustomizeMenuLabel As String = ""
+        Public Property QatCustomizeText As String = ""
+        Public Property QatDialogAddButton As String = ""
+        Public Property QatDialogCancelButton As String = ""
+        Public Property QatDialogCaption As String = ""
+        Public Property QatDialogCategoriesLabel As String = ""
+        Public Property QatDialogOkButton As String = ""
+        Public Property QatDialogPlacementCheckbox As String = ""
+        Public Property QatDialogRemoveButton As String = ""
+        Public Property QatPlaceAboveRibbonText As String = ""
+        Public Property QatPlaceBelowRibbonText As String = ""
+        Public Property QatRemoveItemText As String = ""
+    End Class
+
+    ''' <summary>Event data of a ribbon customize menu.</summary>
+    Public Class RibbonCustomizeEventArgs
+        Inherits EventArgs
+        Public Property Cancel As Boolean
+        Public Property ContextObject As Object
+        Public Property PopupMenu As BaseItem
+    End Class
+
+    ''' <summary>Event data sent before a pop-up opens.</summary>
+    Public Class PopupOpenEventArgs
+        Inherits EventArgs
+        Public Property Cancel As Boolean
+    End Class
+
+    ''' <summary>Colours of a scheme; kept as set.</summary>
+    Public Class ColorScheme
+        Public Property Style As eDotNetBarStyle
+    End Class
+
+    ''' <summary>A site at a form edge that holds docked bars.</summary>
+    Public Class DockSite
+        Inherits Panel
+
+        Public Property BackColor2 As Color
+        Public Property BackColorGradientAngle As Integer
+        Public Property DocumentDockContainer As DocumentDockContainer
+    End Class
+
+    ''' <summary>Root of the document layout of a dock site.</summary>
+    Public Class DocumentBaseContainer
+        Public Property LayoutBounds As Rectangle
+    End Class
+
+    ''' <summary>Holds the bars or containers laid out side by side.</summary>
+    Public Class DocumentDockContainer
+        Inherits DocumentBaseContainer
+
+        Public ReadOnly Property Documents As New List(Of DocumentBaseContainer)
+        Public Property Orientation As eOrientation
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(documents As DocumentBaseContainer(), orientation As eOrientation)
+            If documents IsNot Nothing Then Me.Documents.AddRange(documents)
+            Me.Orientation = orientation
+        End Sub
+    End Class
+
+    ''' <summary>Holds one bar in the document layout.</summary>
+    Public Class DocumentBarContainer
+        Inherits DocumentBaseContainer
+
+        Public Property Bar As Bar
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(bar As Bar, width As Integer, height As Integer)
+            Me.Bar = bar
+            LayoutBounds = New Rectangle(0, 0, width, height)
+        End Sub
+    End Class
+
+    ''' <summary>An item of a dock bar that shows a control.</summary>
+    Public Class DockContainerItem
+        Inherits ControlContainerItem
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(name As String, text As String)
+            Me.Name = name
+            Me.Text = text
+        End Sub
+
+        Public Property DefaultFloatingSize As Size
+        Public Property GlobalItem As Boolean
+    End Class
+
+    ''' <summary>The panel of a dock container item.</summary>
+    Public Class PanelDockContainer
+        Inherits PanelControl
+        Public Property DockContainerItem As DockContainerItem
+    End Class
+
+    ''' <summary>Manages the bars and dock sites of a form and dispatches its shortcuts.</summary>
+    Public Class DotNetBarManager
+        Inherits Component
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(container As IContainer)
+            container.Add(Me)
+        End Sub
+
+        Public ReadOnly Property AutoDispatchShortcuts As New ShortcutsCollection
+        Public Property BottomDockSite As DockSite
+        Public Property LeftDockSite As DockSite
+        Public Property RightDockSite As DockSite
+        Public Property TopDockSite As DockSite
+        Public Property FillDockSite As DockSite
+        Public Property ToolbarBottomDockSite As DockSite
+        Public Property ToolbarLeftDockSite As DockSite
+        Public Property ToolbarRightDockSite As DockSite
+        Public Property ToolbarTopDockSite As DockSite
+        Public Property EnableFullSizeDock As Boolean
+        Public Property LicenseKey As String = ""
+        Public Property MdiSystemItemVisible As Boolean
+        Public Property ParentForm As Form
+        Public Property Style As eDotNetBarStyle
+    End Class
+
+End Namespace

@@ -1,0 +1,157 @@
+' Stand-in for DevComponents.DotNetBar.Controls (TextBoxX, CheckBoxX, ComboBoxEx, GroupPanel, DataGridViewX,
+' ListViewEx, ProgressBarX, ReflectionLabel), each derived from the nearest WinForms control.
+Namespace DevComponents.DotNetBar.Controls
+
+    ''' <summary>A text box with a watermark and an optional custom button.</summary>
+    Public Class TextBoxX
+        Inherits TextBox
+
+        Public Event ButtonCustomClick As EventHandler
+
+        Public Property Border As New ElementStyle
+        Public Property PreventEnterBeep As Boolean
+        Public Property WatermarkEnabled As Boolean = True
+        Public Property WatermarkText As String = ""
+        Public Property WatermarkColor As Color = SystemColors.GrayText
+        Public Property FocusHighlightEnabled As Boolean
+        Public Property ButtonCustom As New InputButtonSettings
+
+        ''' <summary>Raises ButtonCustomClick as when the custom button is pressed.</summary>
+        Public Sub PerformButtonCustomClick()
+            RaiseEvent ButtonCustomClick(Me, EventArgs.Empty)
+        End Sub
+
+        Protected Overrides Sub OnKeyPress(e As KeyPressEventArgs)
+            If PreventEnterBeep AndAlso e.KeyChar = ChrW(13) AndAlso Not Multiline Then e.Handled = True
+            MyBase.OnKeyPress(e)
+        End Sub
+    End Class
+
+    ''' <summary>Settings of a button shown inside an input control.</summary>
+    <TypeConverter(GetType(ExpandableObjectConverter))>
+    Public Class InputButtonSettings
+        Public Property Visible As Boolean
+        Public Property Image As Image
+        Public Property Text As String = ""
+        Public Property Tooltip As String = ""
+        Public Property Enabled As Boolean = True
+    End Class
+
+    ''' <summary>A check box or radio button.</summary>
+    Public Class CheckBoxX
+        Inherits CheckBox
+
+        Private _checkStyle As eCheckBoxStyle
+        Public Property BackgroundStyle As New ElementStyle
+        Public Property Style As eDotNetBarStyle
+        Public Property FocusCuesEnabled As Boolean = True
+        Public Property CheckValue As Object = "N"
+        Public Property CheckValueChecked As Object = "Y"
+        Public Property CheckValueUnchecked As Object = "N"
+
+        Public Property CheckBoxStyle As eCheckBoxStyle
+            Get
+                Return _checkStyle
+            End Get
+            Set(value As eCheckBoxStyle)
+                _checkStyle = value
+                AutoCheck = (value = eCheckBoxStyle.CheckBox)
+            End Set
+        End Property
+
+        Protected Overrides Sub OnClick(e As EventArgs)
+            If _checkStyle = eCheckBoxStyle.RadioButton Then
+                If Not Checked Then Checked = True
+            End If
+            MyBase.OnClick(e)
+        End Sub
+
+        Protected Overrides Sub OnCheckedChanged(e As EventArgs)
+            CheckValue = If(Checked, CheckValueChecked, CheckValueUnchecked)
+            If _checkStyle = eCheckBoxStyle.RadioButton AndAlso Checked AndAlso Parent IsNot Nothing Then
+                For Each c In Parent.Controls.OfType(Of CheckBoxX)()
+                    If c IsNot Me AndAlso c.CheckBoxStyle = eCheckBoxStyle.RadioButton Then c.Checked = False
+                Next
+            End If
+            MyBase.OnCheckedChanged(e)
+        End Sub
+    End Class
+
+    ''' <summary>A combo box that also shows the images of ComboItem entries.</summary>
+    Public Class ComboBoxEx
+        Inherits ComboBox
+
+        Public Property Style As eDotNetBarStyle
+        Public Property WatermarkText As String = ""
+        Public Property FocusCuesEnabled As Boolean = True
+        Public Property RenderBorder As Boolean
+    End Class
+
+    ''' <summary>A panel with a title; the title is the Text, shown by a GroupBox frame.</summary>
+    Public Class GroupPanel
+        Inherits GroupBox
+
+        Public Property CanvasColor As Color
+        Public Property ColorSchemeStyle As eDotNetBarStyle
+        Public Property DisabledBackColor As Color = Color.Empty
+        Public Property DrawTitleBox As Boolean = True
+        Public Property Style As New ElementStyle
+        Public Property StyleMouseDown As New ElementStyle
+        Public Property StyleMouseOver As New ElementStyle
+        Public Property TitleImage As Image
+        Public Property IsShadowEnabled As Boolean
+    End Class
+
+    ''' <summary>A data grid view.</summary>
+    Public Class DataGridViewX
+        Inherits DataGridView
+
+        Public Property HighlightSelectedColumnHeaders As Boolean = True
+        Public Property PaintEnhancedSelection As Boolean = True
+        Public Property SelectAllSignVisible As Boolean = True
+        Public Property UseCustomBackgroundColor As Boolean
+    End Class
+
+    ''' <summary>A grid column of buttons.</summary>
+    Public Class DataGridViewButtonXColumn
+        Inherits DataGridViewButtonColumn
+
+        Public Property ColorTable As eButtonColor
+        Public Property Image As Image
+    End Class
+
+    ''' <summary>A list view.</summary>
+    Public Class ListViewEx
+        Inherits ListView
+
+        Public Property Border As New ElementStyle
+        Public Property DisabledBackColor As Color = Color.Empty
+        Public Property ColumnHeaderFont As Font
+    End Class
+
+    ''' <summary>A progress bar.</summary>
+    Public Class ProgressBarX
+        Inherits ProgressBar
+
+        Public Property BackgroundStyle As New ElementStyle
+        Public Property ColorTable As eProgressBarItemColor
+        Public Property TextVisible As Boolean
+    End Class
+
+    ''' <summary>A label (the reflection is not drawn).</summary>
+    Public Class ReflectionLabel
+        Inherits Label
+
+        Public Property BackgroundStyle As New ElementStyle
+        Public Property ReflectionEnabled As Boolean = True
+    End Class
+
+End Namespace
+
+Namespace DevComponents.DotNetBar
+    Public Enum eProgressBarItemColor
+        Normal
+        Paused
+        [Error]
+    End Enum
+End Namespace
