@@ -11,10 +11,14 @@ Namespace Aspose.Slides
         End Sub
     End Class
 
-    Public Enum ImageFormat
-        Png = 0
-        Jpeg = 1
-    End Enum
+    ' ImageFormat sits in a module so that a file importing both this namespace and System.Drawing.Imaging
+    ' still finds System.Drawing.Imaging.ImageFormat, while Aspose.Slides.ImageFormat names this one.
+    Public Module SlideImageFormats
+        Public Enum ImageFormat
+            Png = 0
+            Jpeg = 1
+        End Enum
+    End Module
 
     Public Interface IImage
         Inherits IDisposable

@@ -903,7 +903,9 @@ Namespace Aspose.Words.MailMerging
         ''' <summary>MERGEFIELDs in document order: w:fldSimple, and runs from fldChar begin to end in one paragraph.</summary>
         Private Shared Function FindFields(root As Ox.OpenXmlElement) As List(Of FoundField)
             Dim found As New List(Of FoundField)
-            For Each paragraph In root.Descendants(Of OxW.Paragraph)().ToList()
+            Dim paragraphs = root.Descendants(Of OxW.Paragraph)().ToList()
+            If TypeOf root Is OxW.Paragraph Then paragraphs.Insert(0, DirectCast(root, OxW.Paragraph))
+            For Each paragraph In paragraphs
                 For Each simple In paragraph.Elements(Of OxW.SimpleField)()
                     Dim name = MergeFieldName(simple.Instruction?.Value)
                     If name IsNot Nothing Then found.Add(New FoundField With {.Name = name, .Paragraph = paragraph, .Elements = New List(Of Ox.OpenXmlElement) From {simple}})

@@ -425,6 +425,13 @@ Namespace DevComponents.AdvTree
             End Get
         End Property
 
+        ''' <summary>Where the node is shown, in tree coordinates.</summary>
+        Public ReadOnly Property Bounds As Rectangle
+            Get
+                Return _view.Bounds
+            End Get
+        End Property
+
         Public Sub Expand()
             _view.Expand()
         End Sub

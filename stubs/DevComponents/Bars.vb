@@ -66,9 +66,6 @@ Namespace DevComponents.DotNetBar
     Public Class Bar
         Inherits ItemControl
 
-        Public Event BeforeCustomizeMenuPopup As EventHandler
-        Public Event DockTabChange As EventHandler
-
         Public Sub New()
         End Sub
 
@@ -90,10 +87,6 @@ Namespace DevComponents.DotNetBar
         Public Property PaddingRight As Integer
         Public Property PaddingTop As Integer
         Public Property PaddingBottom As Integer
-        Public Property CanHide As Boolean
-        Public Property CanDockDocument As Boolean
-        Public Property RoundCorners As Boolean
-        Public Property SelectedDockTab As Integer
     End Class
 
     ''' <summary>A bar holding the context menus of a form; its items show as pop-up menus.</summary>
@@ -142,9 +135,22 @@ Namespace DevComponents.DotNetBar
         Public Property TitleStyleMouseOver As New ElementStyle
         Public Property TitleVisible As Boolean = True
         Public Property ResizeItemsToFit As Boolean
-        Public Property HorizontalItemAlignment As eHorizontalItemsAlignment
         Public Property VerticalItemAlignment As eVerticalItemsAlignment
-        Public Property OverflowButtonImage As Image
+        Public Property AutoSizeItems As Boolean = True
+        Public Property CanCustomize As Boolean = True
+        Public Property ResizeOrderIndex As Integer
+        Public Property OverflowButtonText As String = ""
+        Public Property ShortcutsEnabled As Boolean = True
+
+        ''' <summary>Fits the bar to the size its items need.</summary>
+        Public Sub AutoSyncSize()
+            Dim s = GetPreferredSize(New Size(0, Height))
+            If s.Width > 0 Then Width = s.Width
+        End Sub
+
+        Public Sub ResetCachedContentSize()
+            RecalcLayout()
+        End Sub
     End Class
 
     ''' <summary>A panel of items.</summary>
@@ -165,8 +171,8 @@ Namespace DevComponents.DotNetBar
             AutoCheckOnClick = False
         End Sub
 
-        Public Property Group As Object
-        Public Property ColorTable2 As Object
+        Public Property NotificationMarkSize As Integer
+        Public Property NotificationMarkText As String = ""
 
         Public Property Panel As RibbonPanel
             Get
@@ -190,7 +196,7 @@ Namespace DevComponents.DotNetBar
 
     ''' <summary>The panel shown by a ribbon tab.</summary>
     Public Class RibbonPanel
-        Inherits PanelControl
+        Inherits ElementStylePanel
 
         Public Property RibbonTabItem As RibbonTabItem
     End Class
@@ -200,15 +206,13 @@ Namespace DevComponents.DotNetBar
         Inherits ContainerControl
         Implements IItemHost
 
-        Private ReadOnly _strip As New FlowLayoutPanel With {.Dock = DockStyle.Top, .AutoSize = True, .WrapContents = False}
+        Private ReadOnly _strip As New RibbonStrip With {.Dock = DockStyle.Top, .AutoSize = True}
         Private ReadOnly _items As SubItemsCollection
         Private ReadOnly _qat As SubItemsCollection
         Private _selected As RibbonTabItem
 
         Public Event SelectedRibbonTabChanged As EventHandler
-        Public Event BeforeRibbonPanelPopup As CancelEventHandler
-        Public Event RibbonCustomize As EventHandler(Of RibbonCustomizeEventArgs)
-        Public Event ExpandedChanged As EventHandler
+        Public Event BeforeCustomizeMenuPopup As EventHandler(Of RibbonCustomizeEventArgs)
 
         Public Sub New()
             _items = New SubItemsCollection(Me)
@@ -238,13 +242,24 @@ Namespace DevComponents.DotNetBar
         Public Property SystemText As New RibbonLocalization
         Public Property TabGroupHeight As Integer
         Public Property UseCustomizeDialog As Boolean
-        Public Property CanCustomize As Boolean
-        Public Property AutoExpand As Boolean = True
-        Public Property Expanded As Boolean = True
-        Public Property MdiSystemItemVisible As Boolean
-        Public Property LicenseKey As String = ""
+        Public Property CanCustomize As Boolean = True
+        Private _expanded As Boolean = True
 
-        Public ReadOnly Property RibbonStrip As FlowLayoutPanel
+        ''' <summary>False shows only the tab strip, True also the panel of the selected tab.</summary>
+        Public Property Expanded As Boolean
+            Get
+                Return _expanded
+            End Get
+            Set(value As Boolean)
+                If _expanded = value Then Return
+                _expanded = value
+                For Each p In Controls.OfType(Of RibbonPanel)()
+                    p.Visible = value AndAlso _selected IsNot Nothing AndAlso _selected.Panel Is p
+                Next
+            End Set
+        End Property
+
+        Public ReadOnly Property RibbonStrip As RibbonStrip
             Get
                 Return _strip
             End Get
@@ -288,7 +303,7 @@ Namespace DevComponents.DotNetBar
                 If other IsNot t AndAlso other.Checked Then other.Checked = False
             Next
             For Each p In Controls.OfType(Of RibbonPanel)()
-                p.Visible = (p Is t.Panel)
+                p.Visible = _expanded AndAlso (p Is t.Panel)
             Next
             If t.Panel IsNot Nothing Then
                 t.Panel.Dock = DockStyle.Fill
@@ -311,6 +326,11 @@ Namespace DevComponents.DotNetBar
             Dim p = TryCast(e.Control, RibbonPanel)
             If p IsNot Nothing Then p.Visible = (_selected IsNot Nothing AndAlso _selected.Panel Is p)
         End Sub
+    End Class
+
+    ''' <summary>The strip of a ribbon that shows its tabs and quick access items.</summary>
+    Public Class RibbonStrip
+        Inherits ItemControl
     End Class
 
     ''' <summary>Texts of the ribbon's own menus.</summary>
@@ -349,6 +369,7 @@ Namespace DevComponents.DotNetBar
     ''' <summary>Colours of a scheme; kept as set.</summary>
     Public Class ColorScheme
         Public Property Style As eDotNetBarStyle
+        Public Property MenuBarBackground As Color = SystemColors.MenuBar
     End Class
 
     ''' <summary>A site at a form edge that holds docked bars.</summary>
@@ -358,6 +379,10 @@ Namespace DevComponents.DotNetBar
         Public Property BackColor2 As Color
         Public Property BackColorGradientAngle As Integer
         Public Property DocumentDockContainer As DocumentDockContainer
+
+        Public Sub RecalcLayout()
+            PerformLayout()
+        End Sub
     End Class
 
     ''' <summary>Root of the document layout of a dock site.</summary>

@@ -26,10 +26,9 @@ Namespace DevComponents.DotNetBar
         Public Property Style As eDotNetBarStyle
         Public Property TextColor As Color = Color.Empty
         Public Property ImagePosition As eImagePosition
-        Public Property OptionGroup As String = ""
-        Public Property Shape As Object
-        Public Property SplitButton As Boolean
-        Public Property SymbolColor As Color
+        Public Property ShowSubItems As Boolean = True
+        Public Property SubItemsExpandWidth As Integer
+        Public Property ColorScheme As New ColorScheme
         Public ReadOnly Property Shortcuts As New ShortcutsCollection
 
         Public ReadOnly Property SubItems As SubItemsCollection Implements IItemHost.Items
@@ -63,7 +62,12 @@ Namespace DevComponents.DotNetBar
         Protected Overrides Sub OnClick(e As EventArgs)
             If AutoCheckOnClick Then Checked = Not Checked
             MyBase.OnClick(e)
-            If SubItems.Count > 0 Then _popup.Popup(PointToScreen(New Point(0, Height)))
+            If ShowSubItems AndAlso SubItems.Count > 0 Then _popup.Popup(PointToScreen(New Point(0, Height)))
+        End Sub
+
+        Public Sub RecalcLayout()
+            PerformLayout()
+            Invalidate()
         End Sub
     End Class
 
@@ -79,9 +83,6 @@ Namespace DevComponents.DotNetBar
         Public Property PaddingBottom As Integer
         Public Property TextLineAlignment As StringAlignment
         Public Property WordWrap As Boolean
-        Public Property SingleLineColor As Color
-        Public Property ImagePosition As eImagePosition
-        Public Property Symbol As String = ""
 
         Public Property FontBold As Boolean
             Get
@@ -112,16 +113,13 @@ Namespace DevComponents.DotNetBar
         End Property
     End Class
 
-    ''' <summary>A panel with a kept style (base of PanelEx and the other styled panels).</summary>
-    Public Class PanelControl
+    ''' <summary>A panel with kept style settings; shows its Text when it holds no controls.</summary>
+    Public Class StyledPanel
         Inherits Panel
 
         Public Property CanvasColor As Color
         Public Property ColorSchemeStyle As eDotNetBarStyle
         Public Property DisabledBackColor As Color = Color.Empty
-        Public Property Style As New ItemStyle
-        Public Property StyleMouseDown As New ItemStyle
-        Public Property StyleMouseOver As New ItemStyle
         Public Property ThemeAware As Boolean
         Public Property AntiAlias As Boolean
 
@@ -142,6 +140,22 @@ Namespace DevComponents.DotNetBar
                                       TextFormatFlags.WordBreak Or TextFormatFlags.VerticalCenter Or TextFormatFlags.HorizontalCenter)
             End If
         End Sub
+    End Class
+
+    ''' <summary>A panel whose style is an ItemStyle (base of PanelEx and the dock, tab and navigation panels).</summary>
+    Public Class PanelControl
+        Inherits StyledPanel
+
+        Public Property Style As New ItemStyle
+    End Class
+
+    ''' <summary>A panel whose styles are ElementStyles (base of RibbonPanel and WizardPage).</summary>
+    Public Class ElementStylePanel
+        Inherits StyledPanel
+
+        Public Property Style As New ElementStyle
+        Public Property StyleMouseDown As New ElementStyle
+        Public Property StyleMouseOver As New ElementStyle
     End Class
 
     ''' <summary>A styled panel.</summary>

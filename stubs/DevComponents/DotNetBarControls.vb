@@ -118,6 +118,7 @@ Namespace DevComponents.DotNetBar.Controls
 
         Public Property ColorTable As eButtonColor
         Public Property Image As Image
+        Public Property Style As eDotNetBarStyle
     End Class
 
     ''' <summary>A list view.</summary>

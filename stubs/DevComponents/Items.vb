@@ -548,6 +548,19 @@ Namespace DevComponents.DotNetBar
     ''' <summary>The start button of an Office 2007 ribbon.</summary>
     Public Class Office2007StartButton
         Inherits ApplicationButton
+
+        Private _icon As Icon
+        Public Property BackstageTab As SuperTabControl
+
+        Public Property Icon As Icon
+            Get
+                Return _icon
+            End Get
+            Set(value As Icon)
+                _icon = value
+                If value IsNot Nothing Then Image = value.ToBitmap()
+            End Set
+        End Property
     End Class
 
     ''' <summary>A text label item.</summary>
@@ -803,6 +816,7 @@ Namespace DevComponents.DotNetBar
         End Property
 
         Public Property FontCombo As Boolean
+        Public Property Caption As String = ""
 
         Public Property DisplayMember As String
             Get

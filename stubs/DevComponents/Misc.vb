@@ -209,7 +209,7 @@ Namespace DevComponents.DotNetBar
 
     ''' <summary>One page of a wizard.</summary>
     Public Class WizardPage
-        Inherits PanelControl
+        Inherits ElementStylePanel
 
         Private _next, _back, _finish, _cancel As eWizardButtonState
         Private _nextVisible, _backVisible, _finishVisible, _cancelVisible As eWizardButtonState
@@ -406,6 +406,7 @@ Namespace DevComponents.DotNetBar
         Public Property MinimumTooltipSize As Size
         Public Property PositionBelowControl As Boolean = True
         Public Property TooltipDuration As Integer
+        Public Property MaximumWidth As Integer
         Public Property LicenseKey As String = ""
 
         Public Sub SetSuperTooltip(source As Object, info As SuperTooltipInfo)

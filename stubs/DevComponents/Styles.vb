@@ -20,6 +20,8 @@ Namespace DevComponents.DotNetBar
         Public Property BorderColor As Color = Color.Empty
         Public Property BorderColorSchemePart As eColorSchemePart
         Public Property BorderTopColor As Color = Color.Empty
+        Public Property BorderBottomColor As Color = Color.Empty
+        Public Property BorderRightColor As Color = Color.Empty
         Public Property BorderBottom As eStyleBorderType
         Public Property BorderLeft As eStyleBorderType
         Public Property BorderRight As eStyleBorderType
@@ -61,7 +63,7 @@ Namespace DevComponents.DotNetBar
         Public Property BorderSide As eBorderSide = eBorderSide.All
         Public Property BorderWidth As Integer = 1
         Public Property Font As Font
-        Public Property WordWrap As Boolean
+        Public Property MarginLeft As Integer
     End Class
 
 End Namespace

@@ -292,6 +292,61 @@ Namespace DevComponents.DotNetBar
     End Class
 
     ''' <summary>The panel shown for a button of a NavigationPane.</summary>
+    ''' <summary>The column of buttons of a NavigationPane; its layout can be saved and restored.</summary>
+    Public Class NavigationBar
+        Inherits ItemControl
+
+        Public Sub New()
+            FlowDirection = FlowDirection.TopDown
+            AutoSize = True
+        End Sub
+
+        ''' <summary>The order, visibility and check of the buttons, as
+        ''' &lt;navbarlayout&gt;&lt;navigationbar height=".."&gt;&lt;item index name visible checked/&gt;..</summary>
+        Public Property LayoutDefinition As String
+            Get
+                Dim doc As New Xml.XmlDocument
+                Dim root = doc.AppendChild(doc.CreateElement("navbarlayout"))
+                Dim bar = DirectCast(root.AppendChild(doc.CreateElement("navigationbar")), Xml.XmlElement)
+                bar.SetAttribute("height", Height.ToString())
+                For i = 0 To Items.Count - 1
+                    Dim it = doc.CreateElement("item")
+                    it.SetAttribute("index", i.ToString())
+                    it.SetAttribute("name", Items(i).Name)
+                    it.SetAttribute("visible", Items(i).Visible.ToString().ToLowerInvariant())
+                    Dim b = TryCast(Items(i), ButtonItem)
+                    it.SetAttribute("checked", (b IsNot Nothing AndAlso b.Checked).ToString().ToLowerInvariant())
+                    bar.AppendChild(it)
+                Next
+                Return doc.OuterXml
+            End Get
+            Set(value As String)
+                If String.IsNullOrEmpty(value) Then Return
+                Dim doc As New Xml.XmlDocument
+                doc.LoadXml(value)
+                Dim bar = TryCast(doc.SelectSingleNode("/navbarlayout/navigationbar"), Xml.XmlElement)
+                If bar Is Nothing Then Return
+                Dim h As Integer
+                If Integer.TryParse(bar.GetAttribute("height"), h) AndAlso h > 0 Then Height = h
+                Dim ordered As New List(Of BaseItem)
+                For Each it In bar.ChildNodes.OfType(Of Xml.XmlElement)().OrderBy(Function(x) CInt(Val(x.GetAttribute("index"))))
+                    Dim item = Items(it.GetAttribute("name"))
+                    If item Is Nothing Then Continue For
+                    item.Visible = (it.GetAttribute("visible") <> "false")
+                    Dim b = TryCast(item, ButtonItem)
+                    If b IsNot Nothing AndAlso it.GetAttribute("checked") = "true" Then b.Checked = True
+                    ordered.Add(item)
+                Next
+                For Each item In Items.ToList()
+                    If Not ordered.Contains(item) Then ordered.Add(item)
+                Next
+                Dim keep = ordered.ToArray()
+                Items.Clear()
+                Items.AddRange(keep)
+            End Set
+        End Property
+    End Class
+
     Public Class NavigationPanePanel
         Inherits PanelControl
 
@@ -317,8 +372,7 @@ Namespace DevComponents.DotNetBar
         Inherits Panel
         Implements IItemHost
 
-        Private ReadOnly _buttons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .AutoSize = True, .FlowDirection = FlowDirection.TopDown, .WrapContents = False}
-        Private ReadOnly _items As SubItemsCollection
+        Private ReadOnly _buttons As New NavigationBar With {.Dock = DockStyle.Bottom}
         Private _checked As ButtonItem
         Private _expanded As Boolean = True
 
@@ -326,8 +380,7 @@ Namespace DevComponents.DotNetBar
         Public Event ExpandedChanged As EventHandler
 
         Public Sub New()
-            _items = New SubItemsCollection(Me)
-            AddHandler _items.Changed, Sub(s, e) RecalcLayout()
+            AddHandler _buttons.Items.Changed, Sub(s, e) RecalcLayout()
             TitlePanel = New PanelEx With {.Dock = DockStyle.Top, .Height = 24}
             Controls.Add(TitlePanel)
             Controls.Add(_buttons)
@@ -335,9 +388,22 @@ Namespace DevComponents.DotNetBar
 
         Public ReadOnly Property Items As SubItemsCollection Implements IItemHost.Items
             Get
-                Return _items
+                Return _buttons.Items
             End Get
         End Property
+
+        Public ReadOnly Property NavigationBar As NavigationBar
+            Get
+                Return _buttons
+            End Get
+        End Property
+
+        ''' <summary>Shows every button again.</summary>
+        Public Sub ShowMoreButtons()
+            For Each b In Items
+                b.Visible = True
+            Next
+        End Sub
 
         Public ReadOnly Property TitlePanel As PanelEx
         Public Property AutoSizeButtonImage As Boolean
@@ -380,14 +446,13 @@ Namespace DevComponents.DotNetBar
         End Function
 
         Public Sub RecalcLayout()
-            For Each b In _items.OfType(Of ButtonItem)()
+            For Each b In Items.OfType(Of ButtonItem)()
                 RemoveHandler b.Click, AddressOf ButtonClicked
                 AddHandler b.Click, AddressOf ButtonClicked
             Next
-            ItemHost.Fill(_buttons, _items)
             If _checked Is Nothing Then
-                Dim first = _items.OfType(Of ButtonItem)().FirstOrDefault(Function(b) b.Checked)
-                If first Is Nothing Then first = _items.OfType(Of ButtonItem)().FirstOrDefault(Function(b) b.Visible)
+                Dim first = Items.OfType(Of ButtonItem)().FirstOrDefault(Function(b) b.Checked)
+                If first Is Nothing Then first = Items.OfType(Of ButtonItem)().FirstOrDefault(Function(b) b.Visible)
                 If first IsNot Nothing Then Show(first)
             End If
         End Sub
@@ -403,7 +468,7 @@ Namespace DevComponents.DotNetBar
             If args.Cancel Then Return
             _checked = b
             b.Checked = True
-            For Each other In _items.OfType(Of ButtonItem)()
+            For Each other In Items.OfType(Of ButtonItem)()
                 If other IsNot b Then other.Checked = False
             Next
             For Each p In Controls.OfType(Of NavigationPanePanel)()

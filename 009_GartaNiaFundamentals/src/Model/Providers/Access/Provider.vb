@@ -66,7 +66,7 @@ Namespace Model.Providers.Access
 		''' of them returns Nothing or caches a value. Any code that reads all properties, for
 		''' example by reflection over the instance, throws at the first one.
 		''' </summary>
-		Public Overrides ReadOnly Property DocumentKey As DocumentKey
+		Public Overrides ReadOnly Property DocumentKey As Providers.DocumentKey
 			Get
 				Throw New NotImplementedException
 			End Get
@@ -76,13 +76,13 @@ Namespace Model.Providers.Access
 		''' An override must declare exactly the base member's type, because VB has no covariant
 		''' return types. A real implementation must still declare Users.Address here.
 		''' </summary>
-		Public Overrides ReadOnly Property Address As Users.Address
+		Public Overrides ReadOnly Property Address As Providers.Users.Address
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property AddressType As AddressBook.AddressType
+		Public Overrides ReadOnly Property AddressType As Providers.AddressBook.AddressType
 			Get
 				Throw New NotImplementedException
 			End Get
@@ -92,105 +92,105 @@ Namespace Model.Providers.Access
 		''' The class is NotInheritable, so these getters cannot be replaced in a subclass. A
 		''' working backend needs its own subclass of the base provider.
 		''' </summary>
-		Public Overrides ReadOnly Property ArchiveFolder As ArchiveFolder
+		Public Overrides ReadOnly Property ArchiveFolder As Providers.ArchiveFolder
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property NotificationFolder As NotificationFolder
+		Public Overrides ReadOnly Property NotificationFolder As Providers.NotificationFolder
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property DocumentFlowFolder As DocumentFlowFolder
+		Public Overrides ReadOnly Property DocumentFlowFolder As Providers.DocumentFlowFolder
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property DocumentFlowDisplayStatusItem As DocumentFlowDisplayStatusItem
+		Public Overrides ReadOnly Property DocumentFlowDisplayStatusItem As Providers.DocumentFlowDisplayStatusItem
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property AutomaticDiscardingArchiveFolder As AutomaticDiscardingArchiveFolder
-			Get
-				Throw New NotImplementedException
-
-			End Get
-		End Property
-
-		Public Overrides ReadOnly Property TemplateArchiveFolder As TemplateArchiveFolder
+		Public Overrides ReadOnly Property AutomaticDiscardingArchiveFolder As Providers.AutomaticDiscardingArchiveFolder
 			Get
 				Throw New NotImplementedException
 
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Check As Check.Check
+		Public Overrides ReadOnly Property TemplateArchiveFolder As Providers.TemplateArchiveFolder
+			Get
+				Throw New NotImplementedException
+
+			End Get
+		End Property
+
+		Public Overrides ReadOnly Property Check As Providers.Check.Check
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Company As CompanyPart
+		Public Overrides ReadOnly Property Company As Providers.CompanyPart
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Contact As AddressBook.Contact
+		Public Overrides ReadOnly Property Contact As Providers.AddressBook.Contact
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property CompanyPersonRelation As AddressBook.CompanyPersonRelation
+		Public Overrides ReadOnly Property CompanyPersonRelation As Providers.AddressBook.CompanyPersonRelation
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property ContactSearchResult As AddressBook.ContactSearchResult
+		Public Overrides ReadOnly Property ContactSearchResult As Providers.AddressBook.ContactSearchResult
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Customer As Customer
+		Public Overrides ReadOnly Property Customer As Providers.Customer
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Consultant As Consultant
+		Public Overrides ReadOnly Property Consultant As Providers.Consultant
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property AdsMessage As AdsMessage
+		Public Overrides ReadOnly Property AdsMessage As Providers.AdsMessage
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Survey As Survey
+		Public Overrides ReadOnly Property Survey As Providers.Survey
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Price As Price
+		Public Overrides ReadOnly Property Price As Providers.Price
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property LicenseManager_Country As LicenseManager.Country
+		Public Overrides ReadOnly Property LicenseManager_Country As Providers.LicenseManager.Country
 			Get
 				Throw New NotImplementedException
 			End Get
@@ -200,7 +200,7 @@ Namespace Model.Providers.Access
 		''' Together with the Report members below, this is one of the few getters that pass a
 		''' message: the property name. The other getters carry the framework's default message.
 		''' </summary>
-		Public Overrides ReadOnly Property Version As Version
+		Public Overrides ReadOnly Property Version As Providers.Version
 			Get
 				' Callers catching this see "Version" in Message. Keep the string equal to the
 				' property name if the member is renamed.
@@ -212,7 +212,7 @@ Namespace Model.Providers.Access
 		''' Report, ReportVersion, ReportCustomer and ReportDownloadsLog each name themselves in the
 		''' exception message.
 		''' </summary>
-		Public Overrides ReadOnly Property Report As Report
+		Public Overrides ReadOnly Property Report As Providers.Report
 			Get
 				' The message is the only difference from the other getters; the exception type is
 				' the same.
@@ -220,43 +220,43 @@ Namespace Model.Providers.Access
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property ReportVersion As ReportVersion
+		Public Overrides ReadOnly Property ReportVersion As Providers.ReportVersion
 			Get
 				Throw New NotImplementedException("ReportVersion")
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property ReportCustomer As ReportCustomer
+		Public Overrides ReadOnly Property ReportCustomer As Providers.ReportCustomer
 			Get
 				Throw New NotImplementedException("ReportCustomer")
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property ReportDownloadsLog As ReportDownloadsLog
+		Public Overrides ReadOnly Property ReportDownloadsLog As Providers.ReportDownloadsLog
 			Get
 				Throw New NotImplementedException("ReportDownloadsLog")
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property CustomLabelItem As Localization.CustomLabelItem
+		Public Overrides ReadOnly Property CustomLabelItem As Providers.Localization.CustomLabelItem
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property CustomLabelItemChangeLog As Localization.CustomLabelItemChangeLog
+		Public Overrides ReadOnly Property CustomLabelItemChangeLog As Providers.Localization.CustomLabelItemChangeLog
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property DestinationLog As Email.DestinationLog
+		Public Overrides ReadOnly Property DestinationLog As Providers.Email.DestinationLog
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Diagnostics As Diagnostics
+		Public Overrides ReadOnly Property Diagnostics As Providers.Diagnostics
 			Get
 				Throw New NotImplementedException
 			End Get
@@ -266,157 +266,157 @@ Namespace Model.Providers.Access
 		''' Document, DocumentContent and the other document services throw like every other member.
 		''' Nothing in this provider reads or writes documents.
 		''' </summary>
-		Public Overrides ReadOnly Property Document As Document
+		Public Overrides ReadOnly Property Document As Providers.Document
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property DocumentContent As DocumentContent
+		Public Overrides ReadOnly Property DocumentContent As Providers.DocumentContent
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property DocumentExtension As DocumentExtension
+		Public Overrides ReadOnly Property DocumentExtension As Providers.DocumentExtension
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property DocumentFormat As DocumentFormat
+		Public Overrides ReadOnly Property DocumentFormat As Providers.DocumentFormat
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property DocumentFormatExtension As DocumentFormatExtension
+		Public Overrides ReadOnly Property DocumentFormatExtension As Providers.DocumentFormatExtension
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property DocumentIndexing As Indexing.DocumentIndexing
+		Public Overrides ReadOnly Property DocumentIndexing As Providers.Indexing.DocumentIndexing
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property UnusedIndexes As Indexing.UnusedIndexes
+		Public Overrides ReadOnly Property UnusedIndexes As Providers.Indexing.UnusedIndexes
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property DocumentIndexData As Indexing.DocumentIndexData
+		Public Overrides ReadOnly Property DocumentIndexData As Providers.Indexing.DocumentIndexData
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property DocumentIndexError As Indexing.DocumentIndexError
+		Public Overrides ReadOnly Property DocumentIndexError As Providers.Indexing.DocumentIndexError
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property DocumentStatus As DocumentStatus
+		Public Overrides ReadOnly Property DocumentStatus As Providers.DocumentStatus
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property DocumentStatusProperty As DocumentStatusProperty
+		Public Overrides ReadOnly Property DocumentStatusProperty As Providers.DocumentStatusProperty
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property DocumentStatusPropertyDocumentStatus As DocumentStatusPropertyDocumentStatus
+		Public Overrides ReadOnly Property DocumentStatusPropertyDocumentStatus As Providers.DocumentStatusPropertyDocumentStatus
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property DocumentDirection As DocumentDirection
+		Public Overrides ReadOnly Property DocumentDirection As Providers.DocumentDirection
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property DocumentStore As DocumentStore
+		Public Overrides ReadOnly Property DocumentStore As Providers.DocumentStore
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property DocumentType As DocumentType
+		Public Overrides ReadOnly Property DocumentType As Providers.DocumentType
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property DocumentFlowType As DocumentFlowType
+		Public Overrides ReadOnly Property DocumentFlowType As Providers.DocumentFlowType
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property DocumentFlow As DocumentFlow
+		Public Overrides ReadOnly Property DocumentFlow As Providers.DocumentFlow
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property DocumentFlowPredefinedActor As DocumentFlowPredefinedActor
+		Public Overrides ReadOnly Property DocumentFlowPredefinedActor As Providers.DocumentFlowPredefinedActor
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property DocumentFlowResponseType As DocumentFlowResponseType
+		Public Overrides ReadOnly Property DocumentFlowResponseType As Providers.DocumentFlowResponseType
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property DocumentFlowAction As DocumentFlowAction
+		Public Overrides ReadOnly Property DocumentFlowAction As Providers.DocumentFlowAction
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property DocumentVersion As DocumentVersion
+		Public Overrides ReadOnly Property DocumentVersion As Providers.DocumentVersion
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property DocumentVersionForDocumentDataMove As DocumentVersionForDocumentDataMove
+		Public Overrides ReadOnly Property DocumentVersionForDocumentDataMove As Providers.DocumentVersionForDocumentDataMove
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property EmailAddress As Users.EmailAddress
+		Public Overrides ReadOnly Property EmailAddress As Providers.Users.EmailAddress
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property EmailAddressType As AddressBook.EmailAddressType
+		Public Overrides ReadOnly Property EmailAddressType As Providers.AddressBook.EmailAddressType
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property EncryptContract As EncryptContract
+		Public Overrides ReadOnly Property EncryptContract As Providers.EncryptContract
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property EventEntry As EventEntry
+		Public Overrides ReadOnly Property EventEntry As Providers.EventEntry
 			Get
 				Throw New NotImplementedException
 			End Get
@@ -426,37 +426,37 @@ Namespace Model.Providers.Access
 		''' File and the file-related members throw as well. The connection string captured in the
 		''' constructor is not used by any getter.
 		''' </summary>
-		Public Overrides ReadOnly Property File As File
+		Public Overrides ReadOnly Property File As Providers.File
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property FileFolder As FileFolder
+		Public Overrides ReadOnly Property FileFolder As Providers.FileFolder
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property FileStatus As FileStatus
+		Public Overrides ReadOnly Property FileStatus As Providers.FileStatus
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property FileType As FileType
+		Public Overrides ReadOnly Property FileType As Providers.FileType
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property FileTypeFolder As FileTypeFolder
+		Public Overrides ReadOnly Property FileTypeFolder As Providers.FileTypeFolder
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property FileTypeTemplateDocument As FileTypeTemplateDocument
+		Public Overrides ReadOnly Property FileTypeTemplateDocument As Providers.FileTypeTemplateDocument
 			Get
 				Throw New NotImplementedException
 			End Get
@@ -472,67 +472,67 @@ Namespace Model.Providers.Access
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property GeneralNotificationLink As GeneralNotificationLink
+		Public Overrides ReadOnly Property GeneralNotificationLink As Providers.GeneralNotificationLink
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property GeneralNotificationType As GeneralNotificationType
+		Public Overrides ReadOnly Property GeneralNotificationType As Providers.GeneralNotificationType
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Group As Users.Group
+		Public Overrides ReadOnly Property Group As Providers.Users.Group
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Installation As Installation
+		Public Overrides ReadOnly Property Installation As Providers.Installation
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Instance As Instance
+		Public Overrides ReadOnly Property Instance As Providers.Instance
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Item As Taxonomy.Item
+		Public Overrides ReadOnly Property Item As Providers.Taxonomy.Item
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Label As Localization.Label
+		Public Overrides ReadOnly Property Label As Providers.Localization.Label
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property LabelItem As Localization.LabelItem
+		Public Overrides ReadOnly Property LabelItem As Providers.Localization.LabelItem
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property License As License
+		Public Overrides ReadOnly Property License As Providers.License
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property LicenseModule As LicenseModule
+		Public Overrides ReadOnly Property LicenseModule As Providers.LicenseModule
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property LicenseLanguage As LicenseLanguage
+		Public Overrides ReadOnly Property LicenseLanguage As Providers.LicenseLanguage
 			Get
 				Throw New NotImplementedException
 			End Get
@@ -543,37 +543,37 @@ Namespace Model.Providers.Access
 		''' The MetaForms_ overrides must keep the underscore names from the base class, since
 		''' overrides are matched by name.
 		''' </summary>
-		Public Overrides ReadOnly Property MetaForms_Field As MetaForms.Field
+		Public Overrides ReadOnly Property MetaForms_Field As Providers.MetaForms.Field
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property MetaForms_FieldEnumValue As MetaForms.FieldEnumValue
+		Public Overrides ReadOnly Property MetaForms_FieldEnumValue As Providers.MetaForms.FieldEnumValue
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property MetaForms_Form As MetaForms.Form
+		Public Overrides ReadOnly Property MetaForms_Form As Providers.MetaForms.Form
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property MetaForms_FormVersion As MetaForms.FormVersion
+		Public Overrides ReadOnly Property MetaForms_FormVersion As Providers.MetaForms.FormVersion
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property MetaForms_PropertySelection As MetaForms.PropertySelection
+		Public Overrides ReadOnly Property MetaForms_PropertySelection As Providers.MetaForms.PropertySelection
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property MetaForms_Value As MetaForms.Value
+		Public Overrides ReadOnly Property MetaForms_Value As Providers.MetaForms.Value
 			Get
 				Throw New NotImplementedException
 			End Get
@@ -588,103 +588,103 @@ Namespace Model.Providers.Access
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property MostRecentlyUsed As MostRecentlyUsed
+		Public Overrides ReadOnly Property MostRecentlyUsed As Providers.MostRecentlyUsed
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Notification As Notification
+		Public Overrides ReadOnly Property Notification As Providers.Notification
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property NotificationEmailSentDates As NotificationEmailSentDates
+		Public Overrides ReadOnly Property NotificationEmailSentDates As Providers.NotificationEmailSentDates
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property NotificationReference As NotificationReference
+		Public Overrides ReadOnly Property NotificationReference As Providers.NotificationReference
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property NotificationReminder As NotificationReminder
+		Public Overrides ReadOnly Property NotificationReminder As Providers.NotificationReminder
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property NotificationReminderLog As NotificationReminderLog
+		Public Overrides ReadOnly Property NotificationReminderLog As Providers.NotificationReminderLog
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property NumberSeries As NumberSeries
+		Public Overrides ReadOnly Property NumberSeries As Providers.NumberSeries
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property NumberSeriesYear As NumberSeriesYear
+		Public Overrides ReadOnly Property NumberSeriesYear As Providers.NumberSeriesYear
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property OrganizationalUnit As OrganizationalUnit
+		Public Overrides ReadOnly Property OrganizationalUnit As Providers.OrganizationalUnit
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property OrganizationalUnitFolder As OrganizationalUnitFolder
+		Public Overrides ReadOnly Property OrganizationalUnitFolder As Providers.OrganizationalUnitFolder
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property OrganizationHierachy As OrganizationHierachy
+		Public Overrides ReadOnly Property OrganizationHierachy As Providers.OrganizationHierachy
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Part As Part
+		Public Overrides ReadOnly Property Part As Providers.Part
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property PathElement As PathElement
+		Public Overrides ReadOnly Property PathElement As Providers.PathElement
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Permission As Permission
+		Public Overrides ReadOnly Property Permission As Providers.Permission
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Person As PersonPart
+		Public Overrides ReadOnly Property Person As Providers.PersonPart
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Phone As Users.Phone
+		Public Overrides ReadOnly Property Phone As Providers.Users.Phone
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property PhoneType As AddressBook.PhoneType
+		Public Overrides ReadOnly Property PhoneType As Providers.AddressBook.PhoneType
 			Get
 				Throw New NotImplementedException
 			End Get
@@ -700,110 +700,110 @@ Namespace Model.Providers.Access
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property PropertyProfile As MicrosoftOfficeProperty.PropertyProfile
+		Public Overrides ReadOnly Property PropertyProfile As Providers.MicrosoftOfficeProperty.PropertyProfile
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Role As Role
+		Public Overrides ReadOnly Property Role As Providers.Role
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property RoleForItemSearchEntry As RoleForItemSearchEntry
+		Public Overrides ReadOnly Property RoleForItemSearchEntry As Providers.RoleForItemSearchEntry
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Search As Search.Search
+		Public Overrides ReadOnly Property Search As Providers.Search.Search
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property SearchFilterItem As SearchFilter.SearchFilterItem
+		Public Overrides ReadOnly Property SearchFilterItem As Providers.SearchFilter.SearchFilterItem
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property SearchPreferences As Search.SearchPreferences
+		Public Overrides ReadOnly Property SearchPreferences As Providers.Search.SearchPreferences
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property SearchResult As Search.SearchResult
+		Public Overrides ReadOnly Property SearchResult As Providers.Search.SearchResult
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property SearchCriteria As Search.SearchCriteria
+		Public Overrides ReadOnly Property SearchCriteria As Providers.Search.SearchCriteria
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
 
-		Public Overrides ReadOnly Property SearchResultView As SearchResultView
+		Public Overrides ReadOnly Property SearchResultView As Providers.SearchResultView
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property SearchResultViewColumn As SearchResultViewColumn
+		Public Overrides ReadOnly Property SearchResultViewColumn As Providers.SearchResultViewColumn
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property ServiceStatus As ServiceStatus
+		Public Overrides ReadOnly Property ServiceStatus As Providers.ServiceStatus
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Service As Service
+		Public Overrides ReadOnly Property Service As Providers.Service
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Setting As Setting.Value
+		Public Overrides ReadOnly Property Setting As Providers.Setting.Value
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property SettingLog As Setting.SettingLog
+		Public Overrides ReadOnly Property SettingLog As Providers.Setting.SettingLog
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property TaskType As TaskType
+		Public Overrides ReadOnly Property TaskType As Providers.TaskType
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property TaxonomyType As Taxonomy.TaxonomyType
+		Public Overrides ReadOnly Property TaxonomyType As Providers.Taxonomy.TaxonomyType
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property TemplateFolder As TemplateFolder
+		Public Overrides ReadOnly Property TemplateFolder As Providers.TemplateFolder
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Test As Test
+		Public Overrides ReadOnly Property Test As Providers.Test
 			Get
 				Throw New NotImplementedException
 			End Get
@@ -812,122 +812,122 @@ Namespace Model.Providers.Access
 		''' <summary>
 		''' The brackets are optional here. The override still matches the base member User.
 		''' </summary>
-		Public Overrides ReadOnly Property [User] As Users.User
+		Public Overrides ReadOnly Property [User] As Providers.Users.User
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property UserInformation As Users.UserInformation
+		Public Overrides ReadOnly Property UserInformation As Providers.Users.UserInformation
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property UserPreferences As Preferences.UserPreferences
+		Public Overrides ReadOnly Property UserPreferences As Providers.Preferences.UserPreferences
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
 
-		Public Overrides ReadOnly Property UserToken As UserToken
+		Public Overrides ReadOnly Property UserToken As Providers.UserToken
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property View As View
+		Public Overrides ReadOnly Property View As Providers.View
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property ViewStatus As ViewStatus
+		Public Overrides ReadOnly Property ViewStatus As Providers.ViewStatus
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property WebServer As WebServer
+		Public Overrides ReadOnly Property WebServer As Providers.WebServer
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property OUFolder As OUFolder
+		Public Overrides ReadOnly Property OUFolder As Providers.OUFolder
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Note As Note
+		Public Overrides ReadOnly Property Note As Providers.Note
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property NoteType As NoteType
+		Public Overrides ReadOnly Property NoteType As Providers.NoteType
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property NoteProfile As NoteProfile
+		Public Overrides ReadOnly Property NoteProfile As Providers.NoteProfile
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property ContactType As AddressBook.ContactType
+		Public Overrides ReadOnly Property ContactType As Providers.AddressBook.ContactType
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Icon As Icon.Icon
+		Public Overrides ReadOnly Property Icon As Providers.Icon.Icon
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property IconFolder As Icon.IconFolder
+		Public Overrides ReadOnly Property IconFolder As Providers.Icon.IconFolder
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Shortcut As Shortcut.Shortcut
+		Public Overrides ReadOnly Property Shortcut As Providers.Shortcut.Shortcut
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property FavouriteFolder As Favourites.FavouriteFolder
+		Public Overrides ReadOnly Property FavouriteFolder As Providers.Favourites.FavouriteFolder
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property FavouriteContent As Favourites.FavouriteContent
+		Public Overrides ReadOnly Property FavouriteContent As Providers.Favourites.FavouriteContent
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property FavouriteTab As Favourites.FavouriteTab
+		Public Overrides ReadOnly Property FavouriteTab As Providers.Favourites.FavouriteTab
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property FavouriteTemplate As Favourites.FavouriteTemplate
+		Public Overrides ReadOnly Property FavouriteTemplate As Providers.Favourites.FavouriteTemplate
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property AutomaticFileCreation As Integration.AutomaticFileCreation
+		Public Overrides ReadOnly Property AutomaticFileCreation As Providers.Integration.AutomaticFileCreation
 			Get
 				Throw New NotImplementedException
 			End Get
@@ -937,7 +937,7 @@ Namespace Model.Providers.Access
 		''' Gets the WebSite metadata provider
 		''' </summary>
 		''' <value>The WebSite metadata provider</value>
-		Public Overrides ReadOnly Property WebSite As Web.WebSite
+		Public Overrides ReadOnly Property WebSite As Providers.Web.WebSite
 			Get
 				' The Web overrides that follow throw like the rest. The doc comments on some of
 				' them describe what the member is for, not what this provider does.
@@ -945,49 +945,49 @@ Namespace Model.Providers.Access
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property WebSiteThemeLayout As Web.WebSiteThemeLayout
+		Public Overrides ReadOnly Property WebSiteThemeLayout As Providers.Web.WebSiteThemeLayout
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property WebSiteTheme As Web.WebSiteTheme
+		Public Overrides ReadOnly Property WebSiteTheme As Providers.Web.WebSiteTheme
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property WebSiteThemeFontFamily As Web.WebSiteThemeFontFamily
+		Public Overrides ReadOnly Property WebSiteThemeFontFamily As Providers.Web.WebSiteThemeFontFamily
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property WebSiteThemeBackgroundImage As Web.WebSiteThemeBackgroundImage
+		Public Overrides ReadOnly Property WebSiteThemeBackgroundImage As Providers.Web.WebSiteThemeBackgroundImage
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property WebSiteThemePopular As Web.WebSiteThemePopular
+		Public Overrides ReadOnly Property WebSiteThemePopular As Providers.Web.WebSiteThemePopular
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property WebPartDesign As Web.WebPartDesign
+		Public Overrides ReadOnly Property WebPartDesign As Providers.Web.WebPartDesign
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property WebPartAreaDesign As Web.WebPartAreaDesign
+		Public Overrides ReadOnly Property WebPartAreaDesign As Providers.Web.WebPartAreaDesign
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property WebPartAreaSideDesign As Web.WebPartAreaSideDesign
+		Public Overrides ReadOnly Property WebPartAreaSideDesign As Providers.Web.WebPartAreaSideDesign
 			Get
 				Throw New NotImplementedException
 			End Get
@@ -997,7 +997,7 @@ Namespace Model.Providers.Access
 		''' Gets the WebFolder metadata provider
 		''' </summary>
 		''' <value>The WebFolder metadata provider</value>
-		Public Overrides ReadOnly Property WebFolder As Web.WebFolder
+		Public Overrides ReadOnly Property WebFolder As Providers.Web.WebFolder
 			Get
 				Throw New NotImplementedException
 			End Get
@@ -1007,25 +1007,25 @@ Namespace Model.Providers.Access
 		''' Gets the WebFile metadata provider
 		''' </summary>
 		''' <value>The WebFile metadata provider</value>
-		Public Overrides ReadOnly Property WebFile As Web.WebFile
+		Public Overrides ReadOnly Property WebFile As Providers.Web.WebFile
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property WebPartContentTemplate As Web.WebPartContentTemplate
+		Public Overrides ReadOnly Property WebPartContentTemplate As Providers.Web.WebPartContentTemplate
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property WebPart As Web.WebPart
+		Public Overrides ReadOnly Property WebPart As Providers.Web.WebPart
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property WebSiteZoneTemplate As Web.WebSiteZoneTemplate
+		Public Overrides ReadOnly Property WebSiteZoneTemplate As Providers.Web.WebSiteZoneTemplate
 			Get
 				Throw New NotImplementedException
 			End Get
@@ -1035,19 +1035,19 @@ Namespace Model.Providers.Access
 		''' Gets the WebComment metadata provider
 		''' </summary>
 		''' <value>The WebComment metadata provider</value>
-		Public Overrides ReadOnly Property WebComment As Web.WebComment
+		Public Overrides ReadOnly Property WebComment As Providers.Web.WebComment
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property WebCommentAttachment As Web.WebCommentAttachment
+		Public Overrides ReadOnly Property WebCommentAttachment As Providers.Web.WebCommentAttachment
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property WebMenuDesign As Web.WebMenuDesign
+		Public Overrides ReadOnly Property WebMenuDesign As Providers.Web.WebMenuDesign
 			Get
 				Throw New NotImplementedException
 			End Get
@@ -1057,13 +1057,13 @@ Namespace Model.Providers.Access
 		''' Gets the WebLike metadata provider
 		''' </summary>
 		''' <value>The WebLike metadata provider</value>
-		Public Overrides ReadOnly Property WebLike As Web.WebLike
+		Public Overrides ReadOnly Property WebLike As Providers.Web.WebLike
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property WebProjectSpaceTemplate As Web.WebProjectSpaceTemplate
+		Public Overrides ReadOnly Property WebProjectSpaceTemplate As Providers.Web.WebProjectSpaceTemplate
 			Get
 				Throw New NotImplementedException
 			End Get
@@ -1074,7 +1074,7 @@ Namespace Model.Providers.Access
 		''' Gets the WebStyleSheet metadata provider
 		''' </summary>
 		''' <value>The WebStyleSheet metadata provider</value>
-		Public Overrides ReadOnly Property WebStyleSheet As Web.WebStyleSheet
+		Public Overrides ReadOnly Property WebStyleSheet As Providers.Web.WebStyleSheet
 			Get
 				Throw New NotImplementedException
 			End Get
@@ -1084,7 +1084,7 @@ Namespace Model.Providers.Access
 		''' Gets the WebStyleSheetItem metadata provider
 		''' </summary>
 		''' <value>The WebStyleSheetItem metadata provider</value>
-		Public Overrides ReadOnly Property WebStyleSheetItem As Web.WebStyleSheetItem
+		Public Overrides ReadOnly Property WebStyleSheetItem As Providers.Web.WebStyleSheetItem
 			Get
 				Throw New NotImplementedException
 			End Get
@@ -1094,7 +1094,7 @@ Namespace Model.Providers.Access
 		''' Gets the WebColorType metadata provider
 		''' </summary>
 		''' <value>The WebColorType metadata provider</value>
-		Public Overrides ReadOnly Property WebColorType As Web.WebColorType
+		Public Overrides ReadOnly Property WebColorType As Providers.Web.WebColorType
 			Get
 				Throw New NotImplementedException
 			End Get
@@ -1104,109 +1104,109 @@ Namespace Model.Providers.Access
 		''' Gets the WebStyleSheetColor metadata provider
 		''' </summary>
 		''' <value>The WebStyleSheetColor metadata provider</value>
-		Public Overrides ReadOnly Property WebStyleSheetColor As Web.WebStyleSheetColor
+		Public Overrides ReadOnly Property WebStyleSheetColor As Providers.Web.WebStyleSheetColor
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property WebLogin As Web.WebLogin
+		Public Overrides ReadOnly Property WebLogin As Providers.Web.WebLogin
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property WebPasswordReset As Web.WebPasswordReset
+		Public Overrides ReadOnly Property WebPasswordReset As Providers.Web.WebPasswordReset
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property WebEditedDocument As Web.WebEditedDocument
+		Public Overrides ReadOnly Property WebEditedDocument As Providers.Web.WebEditedDocument
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property WebProcess As Web.WebProcess
+		Public Overrides ReadOnly Property WebProcess As Providers.Web.WebProcess
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property WebTrustedSite As Web.WebTrustedSite
+		Public Overrides ReadOnly Property WebTrustedSite As Providers.Web.WebTrustedSite
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property WebSiteSubscription As Web.WebSiteSubscription
+		Public Overrides ReadOnly Property WebSiteSubscription As Providers.Web.WebSiteSubscription
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property WebStream As Web.WebStream
+		Public Overrides ReadOnly Property WebStream As Providers.Web.WebStream
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property WebSubscribedAction As Web.WebSubscribedAction
+		Public Overrides ReadOnly Property WebSubscribedAction As Providers.Web.WebSubscribedAction
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property WebVisit As Web.WebVisit
+		Public Overrides ReadOnly Property WebVisit As Providers.Web.WebVisit
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property SmsConfirmation As Web.SmsConfirmation
+		Public Overrides ReadOnly Property SmsConfirmation As Providers.Web.SmsConfirmation
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property IPAddress As Web.IPAddress
+		Public Overrides ReadOnly Property IPAddress As Providers.Web.IPAddress
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property AuthenticatorSession As Web.AuthenticatorSession
+		Public Overrides ReadOnly Property AuthenticatorSession As Providers.Web.AuthenticatorSession
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property ExplorerSorting As Explorers.ExplorerSorting
+		Public Overrides ReadOnly Property ExplorerSorting As Providers.Explorers.ExplorerSorting
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property ExplorerItems As Explorers.ExplorerItems
+		Public Overrides ReadOnly Property ExplorerItems As Providers.Explorers.ExplorerItems
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property MapOverlay As MapOverlay
+		Public Overrides ReadOnly Property MapOverlay As Providers.MapOverlay
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property DtSearchNoiseList As DtSearchNoiseList
+		Public Overrides ReadOnly Property DtSearchNoiseList As Providers.DtSearchNoiseList
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property DtSearchLog As DtSearchLog
+		Public Overrides ReadOnly Property DtSearchLog As Providers.DtSearchLog
 			Get
 				Throw New NotImplementedException
 			End Get
@@ -1216,194 +1216,194 @@ Namespace Model.Providers.Access
 		''' VB ignores case, so this override matches the base member whatever capitalisation is
 		''' used.
 		''' </summary>
-		Public Overrides ReadOnly Property dtSearchHelper As dtSearchHelper
+		Public Overrides ReadOnly Property dtSearchHelper As Providers.dtSearchHelper
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property ZipNode As GeneralZIP.ZipNode
+		Public Overrides ReadOnly Property ZipNode As Providers.GeneralZIP.ZipNode
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property FormData As FormData
+		Public Overrides ReadOnly Property FormData As Providers.FormData
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property FormFolder As FormFolder
+		Public Overrides ReadOnly Property FormFolder As Providers.FormFolder
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property ContactPosition As AddressBook.ContactPosition
+		Public Overrides ReadOnly Property ContactPosition As Providers.AddressBook.ContactPosition
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property SQLView As SQLView
+		Public Overrides ReadOnly Property SQLView As Providers.SQLView
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property NextFormCriteria As MetaForms.NextFormCriteria
+		Public Overrides ReadOnly Property NextFormCriteria As Providers.MetaForms.NextFormCriteria
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property AddressFormat As AddressBook.AddressFormat
+		Public Overrides ReadOnly Property AddressFormat As Providers.AddressBook.AddressFormat
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property AddressFormatCountry As AddressBook.AddressFormatCountry
+		Public Overrides ReadOnly Property AddressFormatCountry As Providers.AddressBook.AddressFormatCountry
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Country As AddressBook.Country
+		Public Overrides ReadOnly Property Country As Providers.AddressBook.Country
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property CountryAlias As AddressBook.CountryAlias
+		Public Overrides ReadOnly Property CountryAlias As Providers.AddressBook.CountryAlias
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property TelleRaAddressBook As AddressBook.TelleRaAddressBook
+		Public Overrides ReadOnly Property TelleRaAddressBook As Providers.AddressBook.TelleRaAddressBook
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property TabItem As Designer.TabItem
+		Public Overrides ReadOnly Property TabItem As Providers.Designer.TabItem
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property XamlControl As Designer.XamlControl
+		Public Overrides ReadOnly Property XamlControl As Providers.Designer.XamlControl
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property GartaniaTracking As GartaniaTracking
+		Public Overrides ReadOnly Property GartaniaTracking As Providers.GartaniaTracking
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property UserDefinedMenu As Menu.UserDefinedMenu
+		Public Overrides ReadOnly Property UserDefinedMenu As Providers.Menu.UserDefinedMenu
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property UserDefinedMenuItem As Menu.UserDefinedMenuItem
+		Public Overrides ReadOnly Property UserDefinedMenuItem As Providers.Menu.UserDefinedMenuItem
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property NodeBase As Nodes.NodeBase
+		Public Overrides ReadOnly Property NodeBase As Providers.Nodes.NodeBase
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property ContextMenu As Menu.ContextMenu
+		Public Overrides ReadOnly Property ContextMenu As Providers.Menu.ContextMenu
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
 
-		Public Overrides ReadOnly Property TaskList As TaskList
+		Public Overrides ReadOnly Property TaskList As Providers.TaskList
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property FileStatusProperty As FileStatusProperty
+		Public Overrides ReadOnly Property FileStatusProperty As Providers.FileStatusProperty
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property FileStatusPropertyFileStatus As FileStatusPropertyFileStatus
+		Public Overrides ReadOnly Property FileStatusPropertyFileStatus As Providers.FileStatusPropertyFileStatus
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property WorkflowSendEvent As WorkflowSendEvent
+		Public Overrides ReadOnly Property WorkflowSendEvent As Providers.WorkflowSendEvent
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property CheckInParameters As CheckInParameters
+		Public Overrides ReadOnly Property CheckInParameters As Providers.CheckInParameters
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property MailListType As MailList.MailListType
+		Public Overrides ReadOnly Property MailListType As Providers.MailList.MailListType
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property DocumentMailList As MailList.DocumentMailList
+		Public Overrides ReadOnly Property DocumentMailList As Providers.MailList.DocumentMailList
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property DocumentMailListPart As MailList.DocumentMailListPart
+		Public Overrides ReadOnly Property DocumentMailListPart As Providers.MailList.DocumentMailListPart
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property CustomSendTo As CustomSendTo
+		Public Overrides ReadOnly Property CustomSendTo As Providers.CustomSendTo
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property CustomTimePeriod As CustomTimePeriod
+		Public Overrides ReadOnly Property CustomTimePeriod As Providers.CustomTimePeriod
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property AutomaticDiscardingCode As AutomaticDiscardingCode
+		Public Overrides ReadOnly Property AutomaticDiscardingCode As Providers.AutomaticDiscardingCode
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property DBUpdateTrack As DBUpdateTrack
+		Public Overrides ReadOnly Property DBUpdateTrack As Providers.DBUpdateTrack
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property MetaForms_Skin As MetaFormSkin
+		Public Overrides ReadOnly Property MetaForms_Skin As Providers.MetaFormSkin
 			Get
 				Throw New NotImplementedException
 			End Get
@@ -1412,265 +1412,265 @@ Namespace Model.Providers.Access
 		''' <summary>
 		''' Workflow members throw too. No workflow data can be read through this provider.
 		''' </summary>
-		Public Overrides ReadOnly Property Workflow As Workflow
+		Public Overrides ReadOnly Property Workflow As Providers.Workflow
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property WorkflowVersion As WorkflowVersion
+		Public Overrides ReadOnly Property WorkflowVersion As Providers.WorkflowVersion
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property WorkflowVersionMethod As WorkflowVersionMethod
+		Public Overrides ReadOnly Property WorkflowVersionMethod As Providers.WorkflowVersionMethod
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property WorkflowVersionProperty As WorkflowVersionProperty
+		Public Overrides ReadOnly Property WorkflowVersionProperty As Providers.WorkflowVersionProperty
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property WorkflowInstance As WorkflowInstance
+		Public Overrides ReadOnly Property WorkflowInstance As Providers.WorkflowInstance
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property WorkflowInstanceNode As WorkflowInstanceNode
+		Public Overrides ReadOnly Property WorkflowInstanceNode As Providers.WorkflowInstanceNode
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property SystemEvent As SystemEvent
+		Public Overrides ReadOnly Property SystemEvent As Providers.SystemEvent
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property WorkflowSystemEvent As WorkflowSystemEvent
+		Public Overrides ReadOnly Property WorkflowSystemEvent As Providers.WorkflowSystemEvent
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property WorkflowAccess As WorkflowAccess
+		Public Overrides ReadOnly Property WorkflowAccess As Providers.WorkflowAccess
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property WorkflowExternalSiteRelation As WorkflowExternalSiteRelation
+		Public Overrides ReadOnly Property WorkflowExternalSiteRelation As Providers.WorkflowExternalSiteRelation
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property DocumentShortCut As DocumentShortCut
+		Public Overrides ReadOnly Property DocumentShortCut As Providers.DocumentShortCut
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property WorkflowTracking As WorkflowTracking
+		Public Overrides ReadOnly Property WorkflowTracking As Providers.WorkflowTracking
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property ZipCode As AddressBook.ZipCode
+		Public Overrides ReadOnly Property ZipCode As Providers.AddressBook.ZipCode
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property LogEntry As Log.LogEntry
+		Public Overrides ReadOnly Property LogEntry As Providers.Log.LogEntry
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property LogMerge As Log.LogMerge
+		Public Overrides ReadOnly Property LogMerge As Providers.Log.LogMerge
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property LogException As Log.LogException
+		Public Overrides ReadOnly Property LogException As Providers.Log.LogException
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property PermissionLogEntry As Log.PermissionLogEntry
+		Public Overrides ReadOnly Property PermissionLogEntry As Providers.Log.PermissionLogEntry
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property ModificationLog As Log.ModificationLog
+		Public Overrides ReadOnly Property ModificationLog As Providers.Log.ModificationLog
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property OfflineModificationLog As Log.OfflineModificationLog
+		Public Overrides ReadOnly Property OfflineModificationLog As Providers.Log.OfflineModificationLog
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property ContactExclusion As AddressBook.ContactExclusion
+		Public Overrides ReadOnly Property ContactExclusion As Providers.AddressBook.ContactExclusion
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property ExternalPublishSite As ExternalPublish.ExternalPublishSite
+		Public Overrides ReadOnly Property ExternalPublishSite As Providers.ExternalPublish.ExternalPublishSite
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property ExternalPublishNode As ExternalPublish.ExternalPublishNode
+		Public Overrides ReadOnly Property ExternalPublishNode As Providers.ExternalPublish.ExternalPublishNode
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property ExternalPublishedElement As ExternalPublish.ExternalPublishedElement
+		Public Overrides ReadOnly Property ExternalPublishedElement As Providers.ExternalPublish.ExternalPublishedElement
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property SearchQuery As ExternalPublish.SearchQuery
+		Public Overrides ReadOnly Property SearchQuery As Providers.ExternalPublish.SearchQuery
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property FileReportObject As DocumentsAndFiles.FileReportObject
+		Public Overrides ReadOnly Property FileReportObject As Providers.DocumentsAndFiles.FileReportObject
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property FileRolloutHistory As DocumentsAndFiles.FileRolloutHistory
+		Public Overrides ReadOnly Property FileRolloutHistory As Providers.DocumentsAndFiles.FileRolloutHistory
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Email As Email.Email
+		Public Overrides ReadOnly Property Email As Providers.Email.Email
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property EmailMessage As Email.EmailMessage
+		Public Overrides ReadOnly Property EmailMessage As Providers.Email.EmailMessage
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property TemporaryLicense As TemporaryLicense
+		Public Overrides ReadOnly Property TemporaryLicense As Providers.TemporaryLicense
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property CopyCutPasteObjectIdent As CopyCutPaste.ObjectIdent
+		Public Overrides ReadOnly Property CopyCutPasteObjectIdent As Providers.CopyCutPaste.ObjectIdent
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property CopyCutPasteCommand As CopyCutPaste.Command
+		Public Overrides ReadOnly Property CopyCutPasteCommand As Providers.CopyCutPaste.Command
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property CopyCutPasteObjectsInfo As CopyCutPaste.ObjectsInfo
+		Public Overrides ReadOnly Property CopyCutPasteObjectsInfo As Providers.CopyCutPaste.ObjectsInfo
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property LinkedPicture As LinkedPicture
+		Public Overrides ReadOnly Property LinkedPicture As Providers.LinkedPicture
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Synonym As Search.Synonym
+		Public Overrides ReadOnly Property Synonym As Providers.Search.Synonym
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property LetterMailingList As LetterMailing.LetterMailingList
+		Public Overrides ReadOnly Property LetterMailingList As Providers.LetterMailing.LetterMailingList
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property LetterMailingListEntry As LetterMailing.LetterMailingListEntry
+		Public Overrides ReadOnly Property LetterMailingListEntry As Providers.LetterMailing.LetterMailingListEntry
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property WorkflowActivityLogEntry As WorkflowActivityLogEntry
+		Public Overrides ReadOnly Property WorkflowActivityLogEntry As Providers.WorkflowActivityLogEntry
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Subscription As Subscription
+		Public Overrides ReadOnly Property Subscription As Providers.Subscription
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property SubscriptionInfo As SubscriptionInfo
+		Public Overrides ReadOnly Property SubscriptionInfo As Providers.SubscriptionInfo
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property SubscriptionUser As SubscriptionUser
+		Public Overrides ReadOnly Property SubscriptionUser As Providers.SubscriptionUser
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property HotKey As HotKey
+		Public Overrides ReadOnly Property HotKey As Providers.HotKey
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Configuration As Configuration.Configuration
+		Public Overrides ReadOnly Property Configuration As Providers.Configuration.Configuration
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property UserMobile As Users.UserMobile
+		Public Overrides ReadOnly Property UserMobile As Providers.Users.UserMobile
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property StateArchiveDocument As Archiving.StateArchiveDocument
+		Public Overrides ReadOnly Property StateArchiveDocument As Providers.Archiving.StateArchiveDocument
 			Get
 				Throw New NotImplementedException
 			End Get
@@ -1680,7 +1680,7 @@ Namespace Model.Providers.Access
 		''' This returns Archiving.Company, which is a different type from the CompanyPart returned
 		''' by Company.
 		''' </summary>
-		Public Overrides ReadOnly Property StateArchiveCompany As Archiving.Company
+		Public Overrides ReadOnly Property StateArchiveCompany As Providers.Archiving.Company
 			Get
 				Throw New NotImplementedException
 			End Get
@@ -1690,19 +1690,19 @@ Namespace Model.Providers.Access
 		''' This returns Archiving.Person, which is a different type from the PersonPart returned by
 		''' Person.
 		''' </summary>
-		Public Overrides ReadOnly Property StateArchivePerson As Archiving.Person
+		Public Overrides ReadOnly Property StateArchivePerson As Providers.Archiving.Person
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Period As Archiving.Period
+		Public Overrides ReadOnly Property Period As Providers.Archiving.Period
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property PeriodDocument As Archiving.PeriodDocument
+		Public Overrides ReadOnly Property PeriodDocument As Providers.Archiving.PeriodDocument
 			Get
 				Throw New NotImplementedException
 			End Get
@@ -1712,207 +1712,207 @@ Namespace Model.Providers.Access
 		''' TestResultItem, EnvironmentStatisticsItem and SQLServerSystemInfo also name themselves
 		''' in the exception message.
 		''' </summary>
-		Public Overrides ReadOnly Property TestResultItem As TestResultItem
+		Public Overrides ReadOnly Property TestResultItem As Providers.TestResultItem
 			Get
 				' Keep this string in step with the property name if the member is renamed.
 				Throw New NotImplementedException("TestResultItem")
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property EnvironmentStatisticsItem As EnvironmentStatisticsItem
+		Public Overrides ReadOnly Property EnvironmentStatisticsItem As Providers.EnvironmentStatisticsItem
 			Get
 				Throw New NotImplementedException("EnvironmentStatisticsItem")
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property LogExceptionItem As LogExceptionItem
+		Public Overrides ReadOnly Property LogExceptionItem As Providers.LogExceptionItem
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property ExplorerView As Explorers.ExplorerView
+		Public Overrides ReadOnly Property ExplorerView As Providers.Explorers.ExplorerView
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property ExplorerColumnDescriptor As Explorers.ExplorerColumnDescriptor
+		Public Overrides ReadOnly Property ExplorerColumnDescriptor As Providers.Explorers.ExplorerColumnDescriptor
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property ObjectCustomFieldValue As Explorers.ObjectCustomFieldValue
+		Public Overrides ReadOnly Property ObjectCustomFieldValue As Providers.Explorers.ObjectCustomFieldValue
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property ExplorerCellFormattingRule As Explorers.ExplorerCellFormattingRule
+		Public Overrides ReadOnly Property ExplorerCellFormattingRule As Providers.Explorers.ExplorerCellFormattingRule
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property ExplorerViewUserRelation As Explorers.ExplorerViewUserRelation
+		Public Overrides ReadOnly Property ExplorerViewUserRelation As Providers.Explorers.ExplorerViewUserRelation
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property DebugInfo As DebugInfo
+		Public Overrides ReadOnly Property DebugInfo As Providers.DebugInfo
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property ADOU As AD.ADOU
+		Public Overrides ReadOnly Property ADOU As Providers.AD.ADOU
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property PropertyChangeRule As PropertyChangeRule.PropertyChangeRule
+		Public Overrides ReadOnly Property PropertyChangeRule As Providers.PropertyChangeRule.PropertyChangeRule
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property RuntimeMFRule As RuntimeMFRule.RuntimeMFRule
+		Public Overrides ReadOnly Property RuntimeMFRule As Providers.RuntimeMFRule.RuntimeMFRule
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property PerfomanceTestResult As PerfomanceTest.PerfomanceTestResult
+		Public Overrides ReadOnly Property PerfomanceTestResult As Providers.PerfomanceTest.PerfomanceTestResult
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property EnvironmentStatistics As PerfomanceTest.EnvironmentStatistics
+		Public Overrides ReadOnly Property EnvironmentStatistics As Providers.PerfomanceTest.EnvironmentStatistics
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property SQLServerSystemInfo As PerfomanceTest.SQLServerSystemInfo
+		Public Overrides ReadOnly Property SQLServerSystemInfo As Providers.PerfomanceTest.SQLServerSystemInfo
 			Get
 				' This carries a message, but the sibling PerfomanceTest members above do not.
 				Throw New NotImplementedException("SQLServerSystemInfo")
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property ImageRule As ImageMetadata.ImageRule
+		Public Overrides ReadOnly Property ImageRule As Providers.ImageMetadata.ImageRule
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property AdMappingItem As AD.AdMappingItem
+		Public Overrides ReadOnly Property AdMappingItem As Providers.AD.AdMappingItem
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Feature As Feature
+		Public Overrides ReadOnly Property Feature As Providers.Feature
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property OutlookAppointment As OutlookAppointment
+		Public Overrides ReadOnly Property OutlookAppointment As Providers.OutlookAppointment
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property SearchLogItem As SearchLogItem
+		Public Overrides ReadOnly Property SearchLogItem As Providers.SearchLogItem
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property ArchiveDocument As Archiving.ArchiveDocument
+		Public Overrides ReadOnly Property ArchiveDocument As Providers.Archiving.ArchiveDocument
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property CustomImage As CustomImage
+		Public Overrides ReadOnly Property CustomImage As Providers.CustomImage
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property DocumentStatusTracking As DocumentStatusTracking
+		Public Overrides ReadOnly Property DocumentStatusTracking As Providers.DocumentStatusTracking
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property FileStatusTracking As FileStatusTracking
+		Public Overrides ReadOnly Property FileStatusTracking As Providers.FileStatusTracking
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Subject As Subject
+		Public Overrides ReadOnly Property Subject As Providers.Subject
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property CaseArchiveMapping As CaseArchiveMapping
+		Public Overrides ReadOnly Property CaseArchiveMapping As Providers.CaseArchiveMapping
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property DigitalPostShipment As DigitalPostShipment
+		Public Overrides ReadOnly Property DigitalPostShipment As Providers.DigitalPostShipment
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property DigitalPostAttachment As DigitalPostAttachment
+		Public Overrides ReadOnly Property DigitalPostAttachment As Providers.DigitalPostAttachment
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property DigitalPostReceivedMessage As DigitalPostReceivedMessage
+		Public Overrides ReadOnly Property DigitalPostReceivedMessage As Providers.DigitalPostReceivedMessage
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property DigitalPostMessage As DigitalPostMessage
+		Public Overrides ReadOnly Property DigitalPostMessage As Providers.DigitalPostMessage
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property DigitalPostLog As DigitalPostLog
+		Public Overrides ReadOnly Property DigitalPostLog As Providers.DigitalPostLog
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property DigitalPostSenderSystem As DigitalPostSenderSystem
+		Public Overrides ReadOnly Property DigitalPostSenderSystem As Providers.DigitalPostSenderSystem
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property DigitalPostReceiverSystem As DigitalPostReceiverSystem
+		Public Overrides ReadOnly Property DigitalPostReceiverSystem As Providers.DigitalPostReceiverSystem
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property MailRoomBatchDocument As MailRoomBatchDocument
+		Public Overrides ReadOnly Property MailRoomBatchDocument As Providers.MailRoomBatchDocument
 			Get
 				Throw New NotImplementedException
 			End Get
@@ -1922,31 +1922,31 @@ Namespace Model.Providers.Access
 		''' This throws as well, so ConnectionString is the only connection information this
 		''' provider exposes.
 		''' </summary>
-		Public Overrides ReadOnly Property DatabaseConnection As DatabaseConnection.DatabaseConnection
+		Public Overrides ReadOnly Property DatabaseConnection As Providers.DatabaseConnection.DatabaseConnection
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property UpgradeTimeSlot As UpgradeTimeSlot
+		Public Overrides ReadOnly Property UpgradeTimeSlot As Providers.UpgradeTimeSlot
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property CustomerUpgrade As CustomerUpgrade
+		Public Overrides ReadOnly Property CustomerUpgrade As Providers.CustomerUpgrade
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Alert As Alert.Alert
+		Public Overrides ReadOnly Property Alert As Providers.Alert.Alert
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Activity As Activity.Activity
+		Public Overrides ReadOnly Property Activity As Providers.Activity.Activity
 			Get
 				Throw New NotImplementedException
 			End Get
@@ -1956,144 +1956,144 @@ Namespace Model.Providers.Access
 		''' The Agenda overrides follow, with other members mixed in. Their order does not have to
 		''' match the base class.
 		''' </summary>
-		Public Overrides ReadOnly Property AgendaFolder As Agenda.Folder
+		Public Overrides ReadOnly Property AgendaFolder As Providers.Agenda.Folder
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
-		Public Overrides ReadOnly Property AgendaCommittee As Agenda.Committee
+		Public Overrides ReadOnly Property AgendaCommittee As Providers.Agenda.Committee
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
-		Public Overrides ReadOnly Property AgendaCommitteeMember As Agenda.CommitteeMember
-			Get
-				Throw New NotImplementedException
-			End Get
-		End Property
-
-		Public Overrides ReadOnly Property AgendaFunction As Agenda.AgendaFunction
+		Public Overrides ReadOnly Property AgendaCommitteeMember As Providers.Agenda.CommitteeMember
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property UpdateInfo As UpdateInfo
+		Public Overrides ReadOnly Property AgendaFunction As Providers.Agenda.AgendaFunction
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property AgendaMeeting As Agenda.AgendaMeeting
+		Public Overrides ReadOnly Property UpdateInfo As Providers.UpdateInfo
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property ReportTypeRelation As ReportTypeRelation
+		Public Overrides ReadOnly Property AgendaMeeting As Providers.Agenda.AgendaMeeting
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property AgendaMeetingMember As Agenda.AgendaMeetingMember
+		Public Overrides ReadOnly Property ReportTypeRelation As Providers.ReportTypeRelation
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property OutlookExclusion As OutlookExclusion
+		Public Overrides ReadOnly Property AgendaMeetingMember As Providers.Agenda.AgendaMeetingMember
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property InstallationHistory As InstallationHistory
+		Public Overrides ReadOnly Property OutlookExclusion As Providers.OutlookExclusion
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property AgendaItem As Agenda.AgendaItem
+		Public Overrides ReadOnly Property InstallationHistory As Providers.InstallationHistory
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property AgendaItemForMerge As Agenda.AgendaItemForMerge
+		Public Overrides ReadOnly Property AgendaItem As Providers.Agenda.AgendaItem
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property AgendaItemHistory As Agenda.AgendaItemHistory
+		Public Overrides ReadOnly Property AgendaItemForMerge As Providers.Agenda.AgendaItemForMerge
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property AgendaAttachment As Agenda.AgendaAttachment
+		Public Overrides ReadOnly Property AgendaItemHistory As Providers.Agenda.AgendaItemHistory
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property DtSearchQueryValidationRule As DtSearchQueryValidationRule
+		Public Overrides ReadOnly Property AgendaAttachment As Providers.Agenda.AgendaAttachment
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property ReplacementRule As ReplacementRule
+		Public Overrides ReadOnly Property DtSearchQueryValidationRule As Providers.DtSearchQueryValidationRule
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property AgendaGeneratedDocument As Agenda.AgendaGeneratedDocument
+		Public Overrides ReadOnly Property ReplacementRule As Providers.ReplacementRule
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property General As General
+		Public Overrides ReadOnly Property AgendaGeneratedDocument As Providers.Agenda.AgendaGeneratedDocument
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Currency As Currency
+		Public Overrides ReadOnly Property General As Providers.General
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property CurrencyRate As CurrencyRate
+		Public Overrides ReadOnly Property Currency As Providers.Currency
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property AgendaAnnotatedDocument As Agenda.AgendaAnnotatedDocument
+		Public Overrides ReadOnly Property CurrencyRate As Providers.CurrencyRate
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property AgendaNote As Agenda.AgendaNote
+		Public Overrides ReadOnly Property AgendaAnnotatedDocument As Providers.Agenda.AgendaAnnotatedDocument
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property FeatureTrack As FeatureTrack
+		Public Overrides ReadOnly Property AgendaNote As Providers.Agenda.AgendaNote
+			Get
+				Throw New NotImplementedException
+			End Get
+		End Property
+
+		Public Overrides ReadOnly Property FeatureTrack As Providers.FeatureTrack
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
 
-		Public Overrides ReadOnly Property ComposePdfOutputTab As ComposePdfOutputTab
+		Public Overrides ReadOnly Property ComposePdfOutputTab As Providers.ComposePdfOutputTab
 			Get
 				Throw New NotImplementedException
 			End Get
@@ -2102,49 +2102,49 @@ Namespace Model.Providers.Access
 		''' <summary>
 		''' The Signing members throw like the rest.
 		''' </summary>
-		Public Overrides ReadOnly Property Envelope As Signing.Envelope
+		Public Overrides ReadOnly Property Envelope As Providers.Signing.Envelope
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property EnvelopeDocument As Signing.EnvelopeDocument
+		Public Overrides ReadOnly Property EnvelopeDocument As Providers.Signing.EnvelopeDocument
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Signer As Signing.Signer
+		Public Overrides ReadOnly Property Signer As Providers.Signing.Signer
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property SignerRoleType As Signing.SignerRoleType
+		Public Overrides ReadOnly Property SignerRoleType As Providers.Signing.SignerRoleType
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property SignerRole As Signing.SignerRole
+		Public Overrides ReadOnly Property SignerRole As Providers.Signing.SignerRole
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property SigningMessage As Signing.SigningMessage
+		Public Overrides ReadOnly Property SigningMessage As Providers.Signing.SigningMessage
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property RecycleBinQueueEntry As RecycleBin.QueueEntry
+		Public Overrides ReadOnly Property RecycleBinQueueEntry As Providers.RecycleBin.QueueEntry
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Conversation As Conversation
+		Public Overrides ReadOnly Property Conversation As Providers.Conversation
 			Get
 				Throw New NotImplementedException
 			End Get
@@ -2154,31 +2154,31 @@ Namespace Model.Providers.Access
 		''' APIApplication comes before APIUser here, the reverse of the base class. Override order
 		''' is irrelevant because matching is by name and signature.
 		''' </summary>
-		Public Overrides ReadOnly Property APIApplication As API.APIApplication
+		Public Overrides ReadOnly Property APIApplication As Providers.API.APIApplication
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property APIUser As API.APIUser
+		Public Overrides ReadOnly Property APIUser As Providers.API.APIUser
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property WebHook As WebHook.WebHook
+		Public Overrides ReadOnly Property WebHook As Providers.WebHook.WebHook
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property WebHookEvent As WebHook.WebHookEvent
+		Public Overrides ReadOnly Property WebHookEvent As Providers.WebHook.WebHookEvent
 			Get
 				Throw New NotImplementedException
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property PublishedToOneDriveItem As OneDrive.PublishedToOneDriveItem
+		Public Overrides ReadOnly Property PublishedToOneDriveItem As Providers.OneDrive.PublishedToOneDriveItem
 			Get
 				Throw New NotImplementedException
 			End Get
@@ -2188,7 +2188,7 @@ Namespace Model.Providers.Access
 		''' This is the last override. Every abstract member of the base class has one here; if any
 		''' were missing, the class would not compile.
 		''' </summary>
-		Public Overrides ReadOnly Property ConversationV2 As ConversationV2.Conversation
+		Public Overrides ReadOnly Property ConversationV2 As Providers.ConversationV2.Conversation
 			Get
 				Throw New NotImplementedException
 			End Get

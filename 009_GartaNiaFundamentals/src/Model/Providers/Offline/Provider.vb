@@ -190,7 +190,7 @@ Public NotInheritable Class Provider
 	''' Each part is created on the first read and then reused for the life of this provider.
 	''' Passing Me binds the part to this provider, so two providers never share a part instance.
 	''' </summary>
-	Public Overrides ReadOnly Property FileType As FileType
+	Public Overrides ReadOnly Property FileType As Providers.FileType
 		Get
 			If _FileType Is Nothing Then
 				_FileType = New FileType(Me)
@@ -199,7 +199,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 	Private _DocumentType As DocumentType
-	Public Overrides ReadOnly Property DocumentType As DocumentType
+	Public Overrides ReadOnly Property DocumentType As Providers.DocumentType
 		Get
 			If _DocumentType Is Nothing Then
 				_DocumentType = New DocumentType(Me)
@@ -208,7 +208,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 	Private _DocumentFormat As DocumentFormat
-	Public Overrides ReadOnly Property DocumentFormat As DocumentFormat
+	Public Overrides ReadOnly Property DocumentFormat As Providers.DocumentFormat
 		Get
 			If _DocumentFormat Is Nothing Then
 				_DocumentFormat = New DocumentFormat(Me)
@@ -217,7 +217,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 	Private _DocumentFlowType As DocumentFlowType
-	Public Overrides ReadOnly Property DocumentFlowType As DocumentFlowType
+	Public Overrides ReadOnly Property DocumentFlowType As Providers.DocumentFlowType
 		Get
 			If _DocumentFlowType Is Nothing Then
 				_DocumentFlowType = New DocumentFlowType(Me)
@@ -226,7 +226,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 	Private _DocumentFlow As DocumentFlow
-	Public Overrides ReadOnly Property DocumentFlow As DocumentFlow
+	Public Overrides ReadOnly Property DocumentFlow As Providers.DocumentFlow
 		Get
 			If _DocumentFlow Is Nothing Then
 				_DocumentFlow = New DocumentFlow(Me)
@@ -235,7 +235,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 	Private _DocumentFlowDisplayStatusItem As DocumentFlowDisplayStatusItem
-	Public Overrides ReadOnly Property DocumentFlowDisplayStatusItem As DocumentFlowDisplayStatusItem
+	Public Overrides ReadOnly Property DocumentFlowDisplayStatusItem As Providers.DocumentFlowDisplayStatusItem
 		Get
 			If _DocumentFlowDisplayStatusItem Is Nothing Then
 				_DocumentFlowDisplayStatusItem = New DocumentFlowDisplayStatusItem(Me)
@@ -244,7 +244,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 	Private _DocumentFlowPredefinedActor As DocumentFlowPredefinedActor
-	Public Overrides ReadOnly Property DocumentFlowPredefinedActor As DocumentFlowPredefinedActor
+	Public Overrides ReadOnly Property DocumentFlowPredefinedActor As Providers.DocumentFlowPredefinedActor
 		Get
 			If _DocumentFlowPredefinedActor Is Nothing Then
 				_DocumentFlowPredefinedActor = New DocumentFlowPredefinedActor(Me)
@@ -253,7 +253,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 	Private _DocumentFlowResponseType As DocumentFlowResponseType
-	Public Overrides ReadOnly Property DocumentFlowResponseType As DocumentFlowResponseType
+	Public Overrides ReadOnly Property DocumentFlowResponseType As Providers.DocumentFlowResponseType
 		Get
 			If _DocumentFlowResponseType Is Nothing Then
 				_DocumentFlowResponseType = New DocumentFlowResponseType(Me)
@@ -262,7 +262,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 	Private _DocumentFlowAction As DocumentFlowAction
-	Public Overrides ReadOnly Property DocumentFlowAction As DocumentFlowAction
+	Public Overrides ReadOnly Property DocumentFlowAction As Providers.DocumentFlowAction
 		Get
 			If _DocumentFlowAction Is Nothing Then
 				_DocumentFlowAction = New DocumentFlowAction(Me)
@@ -298,7 +298,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 	Private _TaskType As TaskType
-	Public Overrides ReadOnly Property TaskType As TaskType
+	Public Overrides ReadOnly Property TaskType As Providers.TaskType
 		Get
 			If _TaskType Is Nothing Then
 				_TaskType = New TaskType(Me)
@@ -307,7 +307,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 	Private _TaskList As TaskList
-	Public Overrides ReadOnly Property TaskList As TaskList
+	Public Overrides ReadOnly Property TaskList As Providers.TaskList
 		Get
 			If _TaskList Is Nothing Then
 				_TaskList = New TaskList(Me)
@@ -325,7 +325,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 	Private _DocumentExtension As DocumentExtension
-	Public Overrides ReadOnly Property DocumentExtension As DocumentExtension
+	Public Overrides ReadOnly Property DocumentExtension As Providers.DocumentExtension
 		Get
 			If _DocumentExtension Is Nothing Then
 				_DocumentExtension = New DocumentExtension(Me)
@@ -334,7 +334,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 	Private _DocumentStatus As DocumentStatus
-	Public Overrides ReadOnly Property DocumentStatus As DocumentStatus
+	Public Overrides ReadOnly Property DocumentStatus As Providers.DocumentStatus
 		Get
 			If _DocumentStatus Is Nothing Then
 				_DocumentStatus = New DocumentStatus(Me)
@@ -343,7 +343,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 	Private _DocumentStatusProperty As DocumentStatusProperty
-	Public Overrides ReadOnly Property DocumentStatusProperty As DocumentStatusProperty
+	Public Overrides ReadOnly Property DocumentStatusProperty As Providers.DocumentStatusProperty
 		Get
 			If _DocumentStatusProperty Is Nothing Then
 				_DocumentStatusProperty = New DocumentStatusProperty(Me)
@@ -352,7 +352,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 	Private _DocumentStatusPropertyDocumentStatus As DocumentStatusPropertyDocumentStatus
-	Public Overrides ReadOnly Property DocumentStatusPropertyDocumentStatus As DocumentStatusPropertyDocumentStatus
+	Public Overrides ReadOnly Property DocumentStatusPropertyDocumentStatus As Providers.DocumentStatusPropertyDocumentStatus
 		Get
 			If _DocumentStatusPropertyDocumentStatus Is Nothing Then
 				_DocumentStatusPropertyDocumentStatus = New DocumentStatusPropertyDocumentStatus(Me)
@@ -361,7 +361,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 	Private _FileStatus As FileStatus
-	Public Overrides ReadOnly Property FileStatus As FileStatus
+	Public Overrides ReadOnly Property FileStatus As Providers.FileStatus
 		Get
 			If _FileStatus Is Nothing Then
 				_FileStatus = New FileStatus(Me)
@@ -370,7 +370,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 	Private _FileStatusPropertyFileStatus As FileStatusPropertyFileStatus
-	Public Overrides ReadOnly Property FileStatusPropertyFileStatus As FileStatusPropertyFileStatus
+	Public Overrides ReadOnly Property FileStatusPropertyFileStatus As Providers.FileStatusPropertyFileStatus
 		Get
 			If _FileStatusPropertyFileStatus Is Nothing Then
 				_FileStatusPropertyFileStatus = New FileStatusPropertyFileStatus(Me)
@@ -379,7 +379,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 	Private _View As View
-	Public Overrides ReadOnly Property View As View
+	Public Overrides ReadOnly Property View As Providers.View
 		Get
 			If _View Is Nothing Then
 				_View = New View(Me)
@@ -388,7 +388,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 	Private _ViewStatus As ViewStatus
-	Public Overrides ReadOnly Property ViewStatus As ViewStatus
+	Public Overrides ReadOnly Property ViewStatus As Providers.ViewStatus
 		Get
 			If _ViewStatus Is Nothing Then
 				_ViewStatus = New ViewStatus(Me)
@@ -397,7 +397,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 	Private _Document As Document
-	Public Overrides ReadOnly Property Document As Document
+	Public Overrides ReadOnly Property Document As Providers.Document
 		Get
 			If _Document Is Nothing Then
 				_Document = New Document(Me)
@@ -406,7 +406,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 	Private _DocumentContent As DocumentContent
-	Public Overrides ReadOnly Property DocumentContent As DocumentContent
+	Public Overrides ReadOnly Property DocumentContent As Providers.DocumentContent
 		Get
 			If _DocumentContent Is Nothing Then
 				_DocumentContent = New DocumentContent(Me)
@@ -415,7 +415,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 	Private _DocumentVersion As DocumentVersion
-	Public Overrides ReadOnly Property DocumentVersion As DocumentVersion
+	Public Overrides ReadOnly Property DocumentVersion As Providers.DocumentVersion
 		Get
 			If _DocumentVersion Is Nothing Then
 				_DocumentVersion = New DocumentVersion(Me)
@@ -424,7 +424,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 	Private _DocumentVersionForDocumentDataMove As DocumentVersionForDocumentDataMove
-	Public Overrides ReadOnly Property DocumentVersionForDocumentDataMove As DocumentVersionForDocumentDataMove
+	Public Overrides ReadOnly Property DocumentVersionForDocumentDataMove As Providers.DocumentVersionForDocumentDataMove
 		Get
 			If _DocumentVersionForDocumentDataMove Is Nothing Then
 				_DocumentVersionForDocumentDataMove = New DocumentVersionForDocumentDataMove(Me)
@@ -442,7 +442,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 	Private _NoteType As NoteType
-	Public Overrides ReadOnly Property NoteType As NoteType
+	Public Overrides ReadOnly Property NoteType As Providers.NoteType
 		Get
 			If _NoteType Is Nothing Then
 				_NoteType = New NoteType(Me)
@@ -476,48 +476,48 @@ Public NotInheritable Class Provider
 	''' Members with a backing field are created on first use like the ones above, even though they
 	''' sit in this region.
 	''' </summary>
-	Public Overrides ReadOnly Property DocumentKey As DocumentKey
+	Public Overrides ReadOnly Property DocumentKey As Providers.DocumentKey
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
-	Public Overrides ReadOnly Property Address As Users.Address
-		Get
-			Throw New NotImplementedException
-		End Get
-	End Property
-
-	Public Overrides ReadOnly Property Check As Check.Check
+	Public Overrides ReadOnly Property Address As Providers.Users.Address
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property Company As CompanyPart
+	Public Overrides ReadOnly Property Check As Providers.Check.Check
+		Get
+			Throw New NotImplementedException
+		End Get
+	End Property
+
+	Public Overrides ReadOnly Property Company As Providers.CompanyPart
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property Contact As AddressBook.Contact
+	Public Overrides ReadOnly Property Contact As Providers.AddressBook.Contact
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property CompanyPersonRelation As AddressBook.CompanyPersonRelation
+	Public Overrides ReadOnly Property CompanyPersonRelation As Providers.AddressBook.CompanyPersonRelation
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property ContactSearchResult As AddressBook.ContactSearchResult
+	Public Overrides ReadOnly Property ContactSearchResult As Providers.AddressBook.ContactSearchResult
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property CustomLabelItem As Localization.CustomLabelItem
+	Public Overrides ReadOnly Property CustomLabelItem As Providers.Localization.CustomLabelItem
 		Get
 			Throw new NotImplementedException
 		End Get
@@ -535,7 +535,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property Diagnostics As Diagnostics
+	Public Overrides ReadOnly Property Diagnostics As Providers.Diagnostics
 		Get
 			Throw New NotImplementedException
 		End Get
@@ -545,7 +545,7 @@ Public NotInheritable Class Provider
 	''' Unlike its neighbours in this region, this part is created on first read and reused.
 	''' </summary>
 	Private _DocumentFormatExtension As DocumentFormatExtension
-	Public Overrides ReadOnly Property DocumentFormatExtension As DocumentFormatExtension
+	Public Overrides ReadOnly Property DocumentFormatExtension As Providers.DocumentFormatExtension
 		Get
 			If _DocumentFormatExtension Is Nothing Then
 				_DocumentFormatExtension = New DocumentFormatExtension(Me)
@@ -554,43 +554,43 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property DocumentIndexing As Indexing.DocumentIndexing
+	Public Overrides ReadOnly Property DocumentIndexing As Providers.Indexing.DocumentIndexing
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property UnusedIndexes As Indexing.UnusedIndexes
+	Public Overrides ReadOnly Property UnusedIndexes As Providers.Indexing.UnusedIndexes
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property DocumentIndexData As Indexing.DocumentIndexData
+	Public Overrides ReadOnly Property DocumentIndexData As Providers.Indexing.DocumentIndexData
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property DocumentIndexError As Indexing.DocumentIndexError
+	Public Overrides ReadOnly Property DocumentIndexError As Providers.Indexing.DocumentIndexError
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property DocumentStore As DocumentStore
+	Public Overrides ReadOnly Property DocumentStore As Providers.DocumentStore
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property EmailAddress As Users.EmailAddress
+	Public Overrides ReadOnly Property EmailAddress As Providers.Users.EmailAddress
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property EventEntry As EventEntry
+	Public Overrides ReadOnly Property EventEntry As Providers.EventEntry
 		Get
 			Throw new NotImplementedException
 		End Get
@@ -602,7 +602,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property FileFolder As FileFolder
+	Public Overrides ReadOnly Property FileFolder As Providers.FileFolder
 		Get
 			Throw new NotImplementedException
 		End Get
@@ -614,19 +614,19 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property GeneralNotificationLink As GeneralNotificationLink
+	Public Overrides ReadOnly Property GeneralNotificationLink As Providers.GeneralNotificationLink
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property GeneralNotificationType As GeneralNotificationType
+	Public Overrides ReadOnly Property GeneralNotificationType As Providers.GeneralNotificationType
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property Group As Users.Group
+	Public Overrides ReadOnly Property Group As Providers.Users.Group
 		Get
 			Throw New NotImplementedException
 		End Get
@@ -656,133 +656,133 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property MetaForms_Value As MetaForms.Value
+	Public Overrides ReadOnly Property MetaForms_Value As Providers.MetaForms.Value
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property MetaForms_PropertySelection As MetaForms.PropertySelection
+	Public Overrides ReadOnly Property MetaForms_PropertySelection As Providers.MetaForms.PropertySelection
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property MetaForms_Field As MetaForms.Field
+	Public Overrides ReadOnly Property MetaForms_Field As Providers.MetaForms.Field
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property MetaForms_FieldEnumValue As MetaForms.FieldEnumValue
+	Public Overrides ReadOnly Property MetaForms_FieldEnumValue As Providers.MetaForms.FieldEnumValue
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property MetaForms_Form As MetaForms.Form
+	Public Overrides ReadOnly Property MetaForms_Form As Providers.MetaForms.Form
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property MetaForms_FormVersion As MetaForms.FormVersion
+	Public Overrides ReadOnly Property MetaForms_FormVersion As Providers.MetaForms.FormVersion
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property MostRecentlyUsed As MostRecentlyUsed
+	Public Overrides ReadOnly Property MostRecentlyUsed As Providers.MostRecentlyUsed
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property Notification As Notification
+	Public Overrides ReadOnly Property Notification As Providers.Notification
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property NotificationEmailSentDates As NotificationEmailSentDates
+	Public Overrides ReadOnly Property NotificationEmailSentDates As Providers.NotificationEmailSentDates
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property NotificationReference As NotificationReference
+	Public Overrides ReadOnly Property NotificationReference As Providers.NotificationReference
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property NotificationReminder As NotificationReminder
+	Public Overrides ReadOnly Property NotificationReminder As Providers.NotificationReminder
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property NotificationReminderLog As NotificationReminderLog
+	Public Overrides ReadOnly Property NotificationReminderLog As Providers.NotificationReminderLog
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property NumberSeries As NumberSeries
+	Public Overrides ReadOnly Property NumberSeries As Providers.NumberSeries
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property NumberSeriesYear As NumberSeriesYear
+	Public Overrides ReadOnly Property NumberSeriesYear As Providers.NumberSeriesYear
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property OrganizationalUnit As OrganizationalUnit
+	Public Overrides ReadOnly Property OrganizationalUnit As Providers.OrganizationalUnit
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property OrganizationalUnitFolder As OrganizationalUnitFolder
+	Public Overrides ReadOnly Property OrganizationalUnitFolder As Providers.OrganizationalUnitFolder
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property OrganizationHierachy As OrganizationHierachy
+	Public Overrides ReadOnly Property OrganizationHierachy As Providers.OrganizationHierachy
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property Part As Part
+	Public Overrides ReadOnly Property Part As Providers.Part
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property PathElement As PathElement
+	Public Overrides ReadOnly Property PathElement As Providers.PathElement
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property Permission As Permission
+	Public Overrides ReadOnly Property Permission As Providers.Permission
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property Person As PersonPart
+	Public Overrides ReadOnly Property Person As Providers.PersonPart
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property Phone As Users.Phone
+	Public Overrides ReadOnly Property Phone As Providers.Users.Phone
 		Get
 			Throw New NotImplementedException
 		End Get
@@ -800,19 +800,19 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property Role As Role
+	Public Overrides ReadOnly Property Role As Providers.Role
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property RoleForItemSearchEntry As RoleForItemSearchEntry
+	Public Overrides ReadOnly Property RoleForItemSearchEntry As Providers.RoleForItemSearchEntry
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property Search As Search.Search
+	Public Overrides ReadOnly Property Search As Providers.Search.Search
 		Get
 			Throw New NotImplementedException
 		End Get
@@ -824,85 +824,85 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property SearchPreferences As Search.SearchPreferences
+	Public Overrides ReadOnly Property SearchPreferences As Providers.Search.SearchPreferences
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property SearchResult As Search.SearchResult
+	Public Overrides ReadOnly Property SearchResult As Providers.Search.SearchResult
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property SearchCriteria As Search.SearchCriteria
+	Public Overrides ReadOnly Property SearchCriteria As Providers.Search.SearchCriteria
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property SearchResultView As SearchResultView
+	Public Overrides ReadOnly Property SearchResultView As Providers.SearchResultView
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property SearchResultViewColumn As SearchResultViewColumn
+	Public Overrides ReadOnly Property SearchResultViewColumn As Providers.SearchResultViewColumn
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property ServiceStatus As ServiceStatus
+	Public Overrides ReadOnly Property ServiceStatus As Providers.ServiceStatus
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property Service As Service
+	Public Overrides ReadOnly Property Service As Providers.Service
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property TemplateFolder As TemplateFolder
+	Public Overrides ReadOnly Property TemplateFolder As Providers.TemplateFolder
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property Test As Test
+	Public Overrides ReadOnly Property Test As Providers.Test
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property UserInformation As Users.UserInformation
+	Public Overrides ReadOnly Property UserInformation As Providers.Users.UserInformation
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property UserToken As UserToken
+	Public Overrides ReadOnly Property UserToken As Providers.UserToken
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property FileTypeFolder As FileTypeFolder
+	Public Overrides ReadOnly Property FileTypeFolder As Providers.FileTypeFolder
 		Get
 			Throw New NotImplementedException()
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property FileTypeTemplateDocument As FileTypeTemplateDocument
+	Public Overrides ReadOnly Property FileTypeTemplateDocument As Providers.FileTypeTemplateDocument
 		Get
 			Throw New NotImplementedException()
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property Instance As Instance
+	Public Overrides ReadOnly Property Instance As Providers.Instance
 		Get
 			Throw New NotImplementedException()
 		End Get
@@ -911,31 +911,31 @@ Public NotInheritable Class Provider
 	''' <summary>
 	''' The folder members below throw with the member's name as the exception message.
 	''' </summary>
-	Public Overrides ReadOnly Property ArchiveFolder As ArchiveFolder
+	Public Overrides ReadOnly Property ArchiveFolder As Providers.ArchiveFolder
 		Get
 			Throw New NotImplementedException("ArchiveFolder")
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property NotificationFolder As NotificationFolder
+	Public Overrides ReadOnly Property NotificationFolder As Providers.NotificationFolder
 		Get
 			Throw New NotImplementedException("NotificationFolder")
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property DocumentFlowFolder As DocumentFlowFolder
+	Public Overrides ReadOnly Property DocumentFlowFolder As Providers.DocumentFlowFolder
 		Get
 			Throw New NotImplementedException("DocumentFlowFolder")
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property AutomaticDiscardingArchiveFolder As AutomaticDiscardingArchiveFolder
+	Public Overrides ReadOnly Property AutomaticDiscardingArchiveFolder As Providers.AutomaticDiscardingArchiveFolder
 		Get
 			Throw New NotImplementedException("AutomaticDiscardingArchiveFolder")
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property TemplateArchiveFolder As TemplateArchiveFolder
+	Public Overrides ReadOnly Property TemplateArchiveFolder As Providers.TemplateArchiveFolder
 		Get
 			Throw New NotImplementedException("TemplateArchiveFolder")
 		End Get
@@ -954,55 +954,55 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property OUFolder As OUFolder
+	Public Overrides ReadOnly Property OUFolder As Providers.OUFolder
 		Get
 			Throw New NotImplementedException("OUFolder")
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property Note As Note
+	Public Overrides ReadOnly Property Note As Providers.Note
 		Get
 			Throw New NotImplementedException("OUFolder")
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property GartaniaTracking As GartaniaTracking
+	Public Overrides ReadOnly Property GartaniaTracking As Providers.GartaniaTracking
 		Get
 			Throw New NotImplementedException("Gartania tracking")
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property ContextMenu As Menu.ContextMenu
+	Public Overrides ReadOnly Property ContextMenu As Providers.Menu.ContextMenu
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property Customer As Customer
+	Public Overrides ReadOnly Property Customer As Providers.Customer
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property Installation As Installation
+	Public Overrides ReadOnly Property Installation As Providers.Installation
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property License As License
+	Public Overrides ReadOnly Property License As Providers.License
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property LicenseModule As LicenseModule
+	Public Overrides ReadOnly Property LicenseModule As Providers.LicenseModule
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property LicenseLanguage As LicenseLanguage
+	Public Overrides ReadOnly Property LicenseLanguage As Providers.LicenseLanguage
 		Get
 			Throw new NotImplementedException
 		End Get
@@ -1014,79 +1014,79 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WebServer As WebServer
+	Public Overrides ReadOnly Property WebServer As Providers.WebServer
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property Consultant As Consultant
+	Public Overrides ReadOnly Property Consultant As Providers.Consultant
 		Get
 			Throw New NotImplementedException("Consultant")
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property AdsMessage As AdsMessage
+	Public Overrides ReadOnly Property AdsMessage As Providers.AdsMessage
 		Get
 			Throw New NotImplementedException("AdsMessage")
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property Survey As Survey
+	Public Overrides ReadOnly Property Survey As Providers.Survey
 		Get
 			Throw New NotImplementedException("Survey")
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property TestResultItem As TestResultItem
+	Public Overrides ReadOnly Property TestResultItem As Providers.TestResultItem
 		Get
 			Throw New NotImplementedException("TestResultItem")
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property EnvironmentStatisticsItem As EnvironmentStatisticsItem
+	Public Overrides ReadOnly Property EnvironmentStatisticsItem As Providers.EnvironmentStatisticsItem
 		Get
 			Throw New NotImplementedException("EnvironmentStatisticsItem")
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property Price As Price
+	Public Overrides ReadOnly Property Price As Providers.Price
 		Get
 			Throw New NotImplementedException("Price")
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property LicenseManager_Country As LicenseManager.Country
+	Public Overrides ReadOnly Property LicenseManager_Country As Providers.LicenseManager.Country
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property Version As Version
+	Public Overrides ReadOnly Property Version As Providers.Version
 		Get
 			Throw New NotImplementedException("Version")
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property Report As Report
+	Public Overrides ReadOnly Property Report As Providers.Report
 		Get
 			Throw New NotImplementedException("Report")
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property ReportCustomer As ReportCustomer
+	Public Overrides ReadOnly Property ReportCustomer As Providers.ReportCustomer
 		Get
 			Throw New NotImplementedException("ReportCustomer")
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property ReportVersion As ReportVersion
+	Public Overrides ReadOnly Property ReportVersion As Providers.ReportVersion
 		Get
 			Throw New NotImplementedException("ReportVersion")
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property ReportDownloadsLog As ReportDownloadsLog
+	Public Overrides ReadOnly Property ReportDownloadsLog As Providers.ReportDownloadsLog
 		Get
 			Throw New NotImplementedException("ReportDownloadsLog")
 		End Get
@@ -1099,7 +1099,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property UserDefinedMenuItem As Menu.UserDefinedMenuItem
+	Public Overrides ReadOnly Property UserDefinedMenuItem As Providers.Menu.UserDefinedMenuItem
 		Get
 			Throw New NotImplementedException("OUFolder")
 		End Get
@@ -1137,271 +1137,271 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property Shortcut As Shortcut.Shortcut
+	Public Overrides ReadOnly Property Shortcut As Providers.Shortcut.Shortcut
 		Get
 			Throw New NotImplementedException("Gartania tracking")
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property FavouriteFolder As Favourites.FavouriteFolder
+	Public Overrides ReadOnly Property FavouriteFolder As Providers.Favourites.FavouriteFolder
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property FavouriteContent As Favourites.FavouriteContent
+	Public Overrides ReadOnly Property FavouriteContent As Providers.Favourites.FavouriteContent
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property FavouriteTab As Favourites.FavouriteTab
+	Public Overrides ReadOnly Property FavouriteTab As Providers.Favourites.FavouriteTab
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property FavouriteTemplate As Favourites.FavouriteTemplate
+	Public Overrides ReadOnly Property FavouriteTemplate As Providers.Favourites.FavouriteTemplate
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property AutomaticFileCreation As Integration.AutomaticFileCreation
+	Public Overrides ReadOnly Property AutomaticFileCreation As Providers.Integration.AutomaticFileCreation
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WebSite As Web.WebSite
+	Public Overrides ReadOnly Property WebSite As Providers.Web.WebSite
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WebSiteThemeLayout As Web.WebSiteThemeLayout
+	Public Overrides ReadOnly Property WebSiteThemeLayout As Providers.Web.WebSiteThemeLayout
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WebSiteTheme As Web.WebSiteTheme
+	Public Overrides ReadOnly Property WebSiteTheme As Providers.Web.WebSiteTheme
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WebSiteThemeFontFamily As Web.WebSiteThemeFontFamily
+	Public Overrides ReadOnly Property WebSiteThemeFontFamily As Providers.Web.WebSiteThemeFontFamily
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WebSiteThemeBackgroundImage As Web.WebSiteThemeBackgroundImage
+	Public Overrides ReadOnly Property WebSiteThemeBackgroundImage As Providers.Web.WebSiteThemeBackgroundImage
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WebSiteThemePopular As Web.WebSiteThemePopular
+	Public Overrides ReadOnly Property WebSiteThemePopular As Providers.Web.WebSiteThemePopular
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WebPartDesign As Web.WebPartDesign
+	Public Overrides ReadOnly Property WebPartDesign As Providers.Web.WebPartDesign
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WebPartAreaDesign As Web.WebPartAreaDesign
+	Public Overrides ReadOnly Property WebPartAreaDesign As Providers.Web.WebPartAreaDesign
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WebPartAreaSideDesign As Web.WebPartAreaSideDesign
+	Public Overrides ReadOnly Property WebPartAreaSideDesign As Providers.Web.WebPartAreaSideDesign
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WebFolder As Web.WebFolder
+	Public Overrides ReadOnly Property WebFolder As Providers.Web.WebFolder
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WebFile As Web.WebFile
+	Public Overrides ReadOnly Property WebFile As Providers.Web.WebFile
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WebPartContentTemplate As Web.WebPartContentTemplate
+	Public Overrides ReadOnly Property WebPartContentTemplate As Providers.Web.WebPartContentTemplate
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WebPart As Web.WebPart
+	Public Overrides ReadOnly Property WebPart As Providers.Web.WebPart
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WebSiteZoneTemplate As Web.WebSiteZoneTemplate
+	Public Overrides ReadOnly Property WebSiteZoneTemplate As Providers.Web.WebSiteZoneTemplate
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WebComment As Web.WebComment
+	Public Overrides ReadOnly Property WebComment As Providers.Web.WebComment
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WebCommentAttachment As Web.WebCommentAttachment
+	Public Overrides ReadOnly Property WebCommentAttachment As Providers.Web.WebCommentAttachment
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WebMenuDesign As Web.WebMenuDesign
+	Public Overrides ReadOnly Property WebMenuDesign As Providers.Web.WebMenuDesign
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WebLike As Web.WebLike
+	Public Overrides ReadOnly Property WebLike As Providers.Web.WebLike
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WebProjectSpaceTemplate As Web.WebProjectSpaceTemplate
+	Public Overrides ReadOnly Property WebProjectSpaceTemplate As Providers.Web.WebProjectSpaceTemplate
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WebStyleSheet As Web.WebStyleSheet
+	Public Overrides ReadOnly Property WebStyleSheet As Providers.Web.WebStyleSheet
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WebStyleSheetItem As Web.WebStyleSheetItem
+	Public Overrides ReadOnly Property WebStyleSheetItem As Providers.Web.WebStyleSheetItem
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WebColorType As Web.WebColorType
+	Public Overrides ReadOnly Property WebColorType As Providers.Web.WebColorType
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WebStyleSheetColor As Web.WebStyleSheetColor
+	Public Overrides ReadOnly Property WebStyleSheetColor As Providers.Web.WebStyleSheetColor
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WebLogin As Web.WebLogin
+	Public Overrides ReadOnly Property WebLogin As Providers.Web.WebLogin
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WebPasswordReset As Web.WebPasswordReset
+	Public Overrides ReadOnly Property WebPasswordReset As Providers.Web.WebPasswordReset
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WebEditedDocument As Web.WebEditedDocument
+	Public Overrides ReadOnly Property WebEditedDocument As Providers.Web.WebEditedDocument
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WebProcess As Web.WebProcess
+	Public Overrides ReadOnly Property WebProcess As Providers.Web.WebProcess
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WebTrustedSite As Web.WebTrustedSite
+	Public Overrides ReadOnly Property WebTrustedSite As Providers.Web.WebTrustedSite
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WebSiteSubscription As Web.WebSiteSubscription
+	Public Overrides ReadOnly Property WebSiteSubscription As Providers.Web.WebSiteSubscription
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WebStream As Web.WebStream
+	Public Overrides ReadOnly Property WebStream As Providers.Web.WebStream
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WebSubscribedAction As Web.WebSubscribedAction
+	Public Overrides ReadOnly Property WebSubscribedAction As Providers.Web.WebSubscribedAction
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WebVisit As Web.WebVisit
+	Public Overrides ReadOnly Property WebVisit As Providers.Web.WebVisit
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property SmsConfirmation As Web.SmsConfirmation
+	Public Overrides ReadOnly Property SmsConfirmation As Providers.Web.SmsConfirmation
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property IPAddress As Web.IPAddress
+	Public Overrides ReadOnly Property IPAddress As Providers.Web.IPAddress
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property AuthenticatorSession As Web.AuthenticatorSession
+	Public Overrides ReadOnly Property AuthenticatorSession As Providers.Web.AuthenticatorSession
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property ExplorerSorting As Explorers.ExplorerSorting
+	Public Overrides ReadOnly Property ExplorerSorting As Providers.Explorers.ExplorerSorting
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property DocumentDirection As DocumentDirection
+	Public Overrides ReadOnly Property DocumentDirection As Providers.DocumentDirection
 		Get
 			Throw new NotImplementedException("DocumentDirection")
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property ExplorerItems As Explorers.ExplorerItems
+	Public Overrides ReadOnly Property ExplorerItems As Providers.Explorers.ExplorerItems
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property MapOverlay As MapOverlay
+	Public Overrides ReadOnly Property MapOverlay As Providers.MapOverlay
 		Get
 			Throw New NotImplementedException("MapOverlay")
 		End Get
@@ -1411,7 +1411,7 @@ Public NotInheritable Class Provider
 	''' Created on first read and reused.
 	''' </summary>
 	Private _EncryptContract As EncryptContract
-	Public Overrides ReadOnly Property EncryptContract As EncryptContract
+	Public Overrides ReadOnly Property EncryptContract As Providers.EncryptContract
 		Get
 			If _EncryptContract Is Nothing Then
 				_EncryptContract = New EncryptContract(Me)
@@ -1424,7 +1424,7 @@ Public NotInheritable Class Provider
 	''' <summary>
 	''' Created on first read and reused.
 	''' </summary>
-	Public Overrides ReadOnly Property UserPreferences As Preferences.UserPreferences
+	Public Overrides ReadOnly Property UserPreferences As Providers.Preferences.UserPreferences
 		Get
 			If _UserPreferences Is Nothing Then
 				_UserPreferences = New UserPreferences(Me)
@@ -1441,7 +1441,7 @@ Public NotInheritable Class Provider
 	''' Returns a part created here with this provider, never the user object given to the
 	''' five-argument Create. That clone goes only to the base constructor and SetProvider.
 	''' </summary>
-	Public Overrides ReadOnly Property User As Users.User
+	Public Overrides ReadOnly Property User As Providers.Users.User
 		Get
 			If _OfflineUser Is Nothing Then
 				_OfflineUser = New User(Me)
@@ -1495,7 +1495,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property Configuration As Configuration.Configuration
+	Public Overrides ReadOnly Property Configuration As Providers.Configuration.Configuration
 		Get
 			Throw New NotImplementedException
 		End Get
@@ -1518,7 +1518,7 @@ Public NotInheritable Class Provider
 	''' <summary>
 	''' Created on first read and reused.
 	''' </summary>
-	Public Overrides ReadOnly Property HotKey As HotKey
+	Public Overrides ReadOnly Property HotKey As Providers.HotKey
 		Get
 			If _HotKey Is Nothing Then
 				_HotKey = New HotKey(Me)
@@ -1528,49 +1528,49 @@ Public NotInheritable Class Provider
 	End Property
 
 
-	Public Overrides ReadOnly Property FormData As FormData
+	Public Overrides ReadOnly Property FormData As Providers.FormData
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property FormFolder As FormFolder
+	Public Overrides ReadOnly Property FormFolder As Providers.FormFolder
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property SQLView As SQLView
+	Public Overrides ReadOnly Property SQLView As Providers.SQLView
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property NextFormCriteria As MetaForms.NextFormCriteria
+	Public Overrides ReadOnly Property NextFormCriteria As Providers.MetaForms.NextFormCriteria
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property AddressFormat As AddressBook.AddressFormat
+	Public Overrides ReadOnly Property AddressFormat As Providers.AddressBook.AddressFormat
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property AddressFormatCountry As AddressBook.AddressFormatCountry
+	Public Overrides ReadOnly Property AddressFormatCountry As Providers.AddressBook.AddressFormatCountry
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property Country As AddressBook.Country
+	Public Overrides ReadOnly Property Country As Providers.AddressBook.Country
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property CountryAlias As AddressBook.CountryAlias
+	Public Overrides ReadOnly Property CountryAlias As Providers.AddressBook.CountryAlias
 		Get
 			Throw new NotImplementedException
 		End Get
@@ -1582,67 +1582,67 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property TabItem As Designer.TabItem
+	Public Overrides ReadOnly Property TabItem As Providers.Designer.TabItem
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property CheckInParameters As CheckInParameters
+	Public Overrides ReadOnly Property CheckInParameters As Providers.CheckInParameters
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WorkflowSendEvent As WorkflowSendEvent
+	Public Overrides ReadOnly Property WorkflowSendEvent As Providers.WorkflowSendEvent
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property XamlControl As Designer.XamlControl
+	Public Overrides ReadOnly Property XamlControl As Providers.Designer.XamlControl
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property NodeBase As Nodes.NodeBase
+	Public Overrides ReadOnly Property NodeBase As Providers.Nodes.NodeBase
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property FileStatusProperty As FileStatusProperty
+	Public Overrides ReadOnly Property FileStatusProperty As Providers.FileStatusProperty
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property DtSearchNoiseList As DtSearchNoiseList
+	Public Overrides ReadOnly Property DtSearchNoiseList As Providers.DtSearchNoiseList
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property DtSearchLog As DtSearchLog
+	Public Overrides ReadOnly Property DtSearchLog As Providers.DtSearchLog
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property dtSearchHelper As dtSearchHelper
+	Public Overrides ReadOnly Property dtSearchHelper As Providers.dtSearchHelper
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property CustomSendTo As CustomSendTo
+	Public Overrides ReadOnly Property CustomSendTo As Providers.CustomSendTo
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property CustomTimePeriod As CustomTimePeriod
+	Public Overrides ReadOnly Property CustomTimePeriod As Providers.CustomTimePeriod
 		Get
 			Throw New NotImplementedException
 		End Get
@@ -1652,7 +1652,7 @@ Public NotInheritable Class Provider
 	''' <summary>
 	''' Created on first read and reused.
 	''' </summary>
-	Public Overrides ReadOnly Property AutomaticDiscardingCode As AutomaticDiscardingCode
+	Public Overrides ReadOnly Property AutomaticDiscardingCode As Providers.AutomaticDiscardingCode
 		Get
 			If _AutomaticDiscardingCode Is Nothing Then
 				_AutomaticDiscardingCode = new AutomaticDiscardingCode(Me)
@@ -1661,7 +1661,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property DBUpdateTrack As DBUpdateTrack
+	Public Overrides ReadOnly Property DBUpdateTrack As Providers.DBUpdateTrack
 		Get
 			Throw New NotImplementedException
 		End Get
@@ -1671,7 +1671,7 @@ Public NotInheritable Class Provider
 	''' <summary>
 	''' Created on first read and reused.
 	''' </summary>
-	Public Overrides ReadOnly Property MetaForms_Skin As MetaFormSkin
+	Public Overrides ReadOnly Property MetaForms_Skin As Providers.MetaFormSkin
 		Get
 			If _MetaForms_Skin Is Nothing Then
 				_MetaForms_Skin = New MetaFormSkin(Me)
@@ -1680,74 +1680,74 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property Workflow As Workflow
+	Public Overrides ReadOnly Property Workflow As Providers.Workflow
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WorkflowVersion As WorkflowVersion
+	Public Overrides ReadOnly Property WorkflowVersion As Providers.WorkflowVersion
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WorkflowVersionMethod As WorkflowVersionMethod
+	Public Overrides ReadOnly Property WorkflowVersionMethod As Providers.WorkflowVersionMethod
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WorkflowVersionProperty As WorkflowVersionProperty
+	Public Overrides ReadOnly Property WorkflowVersionProperty As Providers.WorkflowVersionProperty
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WorkflowInstance As WorkflowInstance
+	Public Overrides ReadOnly Property WorkflowInstance As Providers.WorkflowInstance
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WorkflowInstanceNode As WorkflowInstanceNode
+	Public Overrides ReadOnly Property WorkflowInstanceNode As Providers.WorkflowInstanceNode
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property SystemEvent As SystemEvent
+	Public Overrides ReadOnly Property SystemEvent As Providers.SystemEvent
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WorkflowSystemEvent As WorkflowSystemEvent
+	Public Overrides ReadOnly Property WorkflowSystemEvent As Providers.WorkflowSystemEvent
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property DocumentShortCut As DocumentShortCut
+	Public Overrides ReadOnly Property DocumentShortCut As Providers.DocumentShortCut
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
 
-	Public Overrides ReadOnly Property WorkflowTracking As WorkflowTracking
+	Public Overrides ReadOnly Property WorkflowTracking As Providers.WorkflowTracking
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WorkflowAccess As WorkflowAccess
+	Public Overrides ReadOnly Property WorkflowAccess As Providers.WorkflowAccess
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WorkflowExternalSiteRelation As WorkflowExternalSiteRelation
+	Public Overrides ReadOnly Property WorkflowExternalSiteRelation As Providers.WorkflowExternalSiteRelation
 		Get
 			Throw new NotImplementedException
 		End Get
@@ -1777,7 +1777,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property ContactExclusion As AddressBook.ContactExclusion
+	Public Overrides ReadOnly Property ContactExclusion As Providers.AddressBook.ContactExclusion
 		Get
 			Throw New NotImplementedException
 		End Get
@@ -1831,85 +1831,85 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property TemporaryLicense As TemporaryLicense
+	Public Overrides ReadOnly Property TemporaryLicense As Providers.TemporaryLicense
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property CopyCutPasteCommand As CopyCutPaste.Command
+	Public Overrides ReadOnly Property CopyCutPasteCommand As Providers.CopyCutPaste.Command
 		Get
 			Throw New NotImplementedException()
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property CopyCutPasteObjectIdent As CopyCutPaste.ObjectIdent
+	Public Overrides ReadOnly Property CopyCutPasteObjectIdent As Providers.CopyCutPaste.ObjectIdent
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property CopyCutPasteObjectsInfo As CopyCutPaste.ObjectsInfo
+	Public Overrides ReadOnly Property CopyCutPasteObjectsInfo As Providers.CopyCutPaste.ObjectsInfo
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property LinkedPicture As LinkedPicture
+	Public Overrides ReadOnly Property LinkedPicture As Providers.LinkedPicture
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property Synonym As Search.Synonym
+	Public Overrides ReadOnly Property Synonym As Providers.Search.Synonym
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property LetterMailingList As LetterMailing.LetterMailingList
+	Public Overrides ReadOnly Property LetterMailingList As Providers.LetterMailing.LetterMailingList
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property LetterMailingListEntry As LetterMailing.LetterMailingListEntry
+	Public Overrides ReadOnly Property LetterMailingListEntry As Providers.LetterMailing.LetterMailingListEntry
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property NoteProfile As NoteProfile
+	Public Overrides ReadOnly Property NoteProfile As Providers.NoteProfile
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WorkflowActivityLogEntry As WorkflowActivityLogEntry
+	Public Overrides ReadOnly Property WorkflowActivityLogEntry As Providers.WorkflowActivityLogEntry
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property Subscription As Subscription
+	Public Overrides ReadOnly Property Subscription As Providers.Subscription
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property SubscriptionInfo As SubscriptionInfo
+	Public Overrides ReadOnly Property SubscriptionInfo As Providers.SubscriptionInfo
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property SubscriptionUser As SubscriptionUser
+	Public Overrides ReadOnly Property SubscriptionUser As Providers.SubscriptionUser
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property UserMobile As Users.UserMobile
+	Public Overrides ReadOnly Property UserMobile As Providers.Users.UserMobile
 		Get
 			Throw new NotImplementedException
 		End Get
@@ -1951,7 +1951,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property LogExceptionItem As LogExceptionItem
+	Public Overrides ReadOnly Property LogExceptionItem As Providers.LogExceptionItem
 		Get
 			throw new NotImplementedException
 		End Get
@@ -2020,13 +2020,13 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property PropertyChangeRule As PropertyChangeRule.PropertyChangeRule
+	Public Overrides ReadOnly Property PropertyChangeRule As Providers.PropertyChangeRule.PropertyChangeRule
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property RuntimeMFRule As RuntimeMFRule.RuntimeMFRule
+	Public Overrides ReadOnly Property RuntimeMFRule As Providers.RuntimeMFRule.RuntimeMFRule
 		Get
 			Throw New NotImplementedException
 		End Get
@@ -2069,19 +2069,19 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property Feature As Feature
+	Public Overrides ReadOnly Property Feature As Providers.Feature
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property OutlookAppointment As OutlookAppointment
+	Public Overrides ReadOnly Property OutlookAppointment As Providers.OutlookAppointment
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property SearchLogItem As SearchLogItem
+	Public Overrides ReadOnly Property SearchLogItem As Providers.SearchLogItem
 		Get
 			Throw New NotImplementedException
 		End Get
@@ -2117,7 +2117,7 @@ Public NotInheritable Class Provider
 	''' <summary>
 	''' Created on first read and reused.
 	''' </summary>
-	Public Overrides ReadOnly Property CustomImage As CustomImage
+	Public Overrides ReadOnly Property CustomImage As Providers.CustomImage
 		Get
 			If _CustomImage Is Nothing Then
 				_CustomImage = New CustomImage(Me)
@@ -2126,13 +2126,13 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property DocumentStatusTracking As DocumentStatusTracking
+	Public Overrides ReadOnly Property DocumentStatusTracking As Providers.DocumentStatusTracking
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property FileStatusTracking As FileStatusTracking
+	Public Overrides ReadOnly Property FileStatusTracking As Providers.FileStatusTracking
 		Get
 			Throw New NotImplementedException
 		End Get
@@ -2142,7 +2142,7 @@ Public NotInheritable Class Provider
 	''' <summary>
 	''' Created on first read and reused.
 	''' </summary>
-	Public Overrides ReadOnly Property Subject As Subject
+	Public Overrides ReadOnly Property Subject As Providers.Subject
 		Get
 			If _Subject Is Nothing Then
 				_Subject = New Subject(Me)
@@ -2151,47 +2151,47 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property CaseArchiveMapping As CaseArchiveMapping
+	Public Overrides ReadOnly Property CaseArchiveMapping As Providers.CaseArchiveMapping
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
-	Public Overrides ReadOnly Property DigitalPostShipment As DigitalPostShipment
+	Public Overrides ReadOnly Property DigitalPostShipment As Providers.DigitalPostShipment
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
-	Public Overrides ReadOnly Property DigitalPostReceivedMessage As DigitalPostReceivedMessage
+	Public Overrides ReadOnly Property DigitalPostReceivedMessage As Providers.DigitalPostReceivedMessage
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
-	Public Overrides ReadOnly Property DigitalPostMessage As DigitalPostMessage
+	Public Overrides ReadOnly Property DigitalPostMessage As Providers.DigitalPostMessage
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
-	Public Overrides ReadOnly Property DigitalPostAttachment As DigitalPostAttachment
+	Public Overrides ReadOnly Property DigitalPostAttachment As Providers.DigitalPostAttachment
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
-	Public Overrides ReadOnly Property DigitalPostLog As DigitalPostLog
+	Public Overrides ReadOnly Property DigitalPostLog As Providers.DigitalPostLog
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
-	Public Overrides ReadOnly Property DigitalPostSenderSystem As DigitalPostSenderSystem
+	Public Overrides ReadOnly Property DigitalPostSenderSystem As Providers.DigitalPostSenderSystem
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
-	Public Overrides ReadOnly Property DigitalPostReceiverSystem As DigitalPostReceiverSystem
+	Public Overrides ReadOnly Property DigitalPostReceiverSystem As Providers.DigitalPostReceiverSystem
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
-	Public Overrides ReadOnly Property MailRoomBatchDocument As MailRoomBatchDocument
+	Public Overrides ReadOnly Property MailRoomBatchDocument As Providers.MailRoomBatchDocument
 		Get
 			Throw New NotImplementedException
 		End Get
@@ -2202,13 +2202,13 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property UpgradeTimeSlot As UpgradeTimeSlot
+	Public Overrides ReadOnly Property UpgradeTimeSlot As Providers.UpgradeTimeSlot
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property CustomerUpgrade As CustomerUpgrade
+	Public Overrides ReadOnly Property CustomerUpgrade As Providers.CustomerUpgrade
 		Get
 			Throw New NotImplementedException
 		End Get
@@ -2244,7 +2244,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property UpdateInfo As UpdateInfo
+	Public Overrides ReadOnly Property UpdateInfo As Providers.UpdateInfo
 		Get
 			Throw New NotImplementedException("UpdateInfo")
 		End Get
@@ -2256,7 +2256,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property ReportTypeRelation As ReportTypeRelation
+	Public Overrides ReadOnly Property ReportTypeRelation As Providers.ReportTypeRelation
 		Get
 			Throw New NotImplementedException
 		End Get
@@ -2272,7 +2272,7 @@ Public NotInheritable Class Provider
 	''' <summary>
 	''' Created on first read and reused.
 	''' </summary>
-	Public Overrides ReadOnly Property OutlookExclusion As OutlookExclusion
+	Public Overrides ReadOnly Property OutlookExclusion As Providers.OutlookExclusion
 		Get
 			If _OutlookExclusion Is Nothing Then
 				_OutlookExclusion = New OutlookExclusion(Me)
@@ -2281,7 +2281,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property InstallationHistory As InstallationHistory
+	Public Overrides ReadOnly Property InstallationHistory As Providers.InstallationHistory
 		Get
 			Throw New NotImplementedException
 		End Get
@@ -2315,7 +2315,7 @@ Public NotInheritable Class Provider
 	''' <summary>
 	''' Created on first read and reused, while the other dtSearch members throw.
 	''' </summary>
-	Public Overrides ReadOnly Property DtSearchQueryValidationRule As DtSearchQueryValidationRule
+	Public Overrides ReadOnly Property DtSearchQueryValidationRule As Providers.DtSearchQueryValidationRule
 		Get
 			If _DtSearchQueryValidationRule Is Nothing Then
 				_DtSearchQueryValidationRule = New DtSearchQueryValidationRule(Me)
@@ -2324,7 +2324,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property ReplacementRule As ReplacementRule
+	Public Overrides ReadOnly Property ReplacementRule As Providers.ReplacementRule
 		Get
 			Throw New NotImplementedException
 		End Get
@@ -2336,7 +2336,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property General As General
+	Public Overrides ReadOnly Property General As Providers.General
 		Get
 			Throw New NotImplementedException
 		End Get
@@ -2346,7 +2346,7 @@ Public NotInheritable Class Provider
 	''' <summary>
 	''' Created on first read and reused, while CurrencyRate throws.
 	''' </summary>
-	Public Overrides ReadOnly Property Currency As Currency
+	Public Overrides ReadOnly Property Currency As Providers.Currency
 		Get
 			If _Currency Is Nothing Then
 				_Currency = New Currency(Me)
@@ -2355,7 +2355,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property CurrencyRate As CurrencyRate
+	Public Overrides ReadOnly Property CurrencyRate As Providers.CurrencyRate
 		Get
 			Throw New NotImplementedException
 		End Get
@@ -2373,7 +2373,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property FeatureTrack As FeatureTrack
+	Public Overrides ReadOnly Property FeatureTrack As Providers.FeatureTrack
 		Get
 			Throw New NotImplementedException
 		End Get
@@ -2383,7 +2383,7 @@ Public NotInheritable Class Provider
 	''' <summary>
 	''' Created on first read and reused.
 	''' </summary>
-	Public Overrides ReadOnly Property ComposePdfOutputTab As ComposePdfOutputTab
+	Public Overrides ReadOnly Property ComposePdfOutputTab As Providers.ComposePdfOutputTab
 		Get
 			If _ComposePdfOutputTab Is Nothing Then
 				_ComposePdfOutputTab = New ComposePdfOutputTab(Me)
@@ -2410,60 +2410,60 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property Envelope As Signing.Envelope
+	Public Overrides ReadOnly Property Envelope As Providers.Signing.Envelope
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property EnvelopeDocument As Signing.EnvelopeDocument
+	Public Overrides ReadOnly Property EnvelopeDocument As Providers.Signing.EnvelopeDocument
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property Signer As Signing.Signer
+	Public Overrides ReadOnly Property Signer As Providers.Signing.Signer
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property SignerRoleType As Signing.SignerRoleType
+	Public Overrides ReadOnly Property SignerRoleType As Providers.Signing.SignerRoleType
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property SignerRole As Signing.SignerRole
+	Public Overrides ReadOnly Property SignerRole As Providers.Signing.SignerRole
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
-	Public Overrides ReadOnly Property APIApplication As API.APIApplication
-		Get
-			Throw New NotImplementedException
-		End Get
-	End Property
-
-	Public Overrides ReadOnly Property APIUser As API.APIUser
+	Public Overrides ReadOnly Property APIApplication As Providers.API.APIApplication
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WebHook As WebHook.WebHook
+	Public Overrides ReadOnly Property APIUser As Providers.API.APIUser
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property WebHookEvent As WebHook.WebHookEvent
+	Public Overrides ReadOnly Property WebHook As Providers.WebHook.WebHook
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property PublishedToOneDriveItem As OneDrive.PublishedToOneDriveItem
+	Public Overrides ReadOnly Property WebHookEvent As Providers.WebHook.WebHookEvent
+		Get
+			Throw New NotImplementedException
+		End Get
+	End Property
+
+	Public Overrides ReadOnly Property PublishedToOneDriveItem As Providers.OneDrive.PublishedToOneDriveItem
 		Get
 			Throw New NotImplementedException
 		End Get

@@ -380,7 +380,7 @@ Namespace Model.Providers.WebService
         ''' depends on the Imports at the top. Check those before adding or removing an Imports
         ''' line.
         ''' </summary>
-        Public Overrides ReadOnly Property SearchResultView() As SearchResultView
+        Public Overrides ReadOnly Property SearchResultView() As Providers.SearchResultView
             Get
                 If _SearchResultView Is Nothing Then
                     _SearchResultView = New GartaNia.Fundamentals.Model.Providers.Webservice.SearchResultView(Me)

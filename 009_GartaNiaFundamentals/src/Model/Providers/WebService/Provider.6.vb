@@ -396,7 +396,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property Customer As Customer
+        Public Overrides ReadOnly Property Customer As Providers.Customer
             Get
                 ' Every read throws, and no field is cached, so repeated reads throw again. The
                 ' exception has no message, so only the stack trace shows which area was
@@ -405,7 +405,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property Installation As Installation
+        Public Overrides ReadOnly Property Installation As Providers.Installation
             Get
                 ' Throws on every read, with no message. Code that runs against any provider must
                 ' not touch Installation when this one is active.
@@ -413,7 +413,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property License As License
+        Public Overrides ReadOnly Property License As Providers.License
             Get
                 ' This area is built on first read, unlike the license-related areas around it,
                 ' which throw. Callers can rely on License but not on LicenseModule,
@@ -423,7 +423,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property LicenseModule As LicenseModule
+        Public Overrides ReadOnly Property LicenseModule As Providers.LicenseModule
             Get
                 ' Throws on every read even though License itself works. A license check that also
                 ' reads modules fails on this provider.
@@ -431,7 +431,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property LicenseLanguage As LicenseLanguage
+        Public Overrides ReadOnly Property LicenseLanguage As Providers.LicenseLanguage
             Get
                 ' Throws on every read, with no message, the same as LicenseModule.
                 Throw New NotImplementedException
@@ -446,14 +446,14 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property WebServer As WebServer
+        Public Overrides ReadOnly Property WebServer As Providers.WebServer
             Get
                 ' Throws on every read, with no message.
                 Throw New NotImplementedException
             End Get
         End Property
 
-        Public Overrides ReadOnly Property Consultant As Consultant
+        Public Overrides ReadOnly Property Consultant As Providers.Consultant
             Get
                 ' Throws on every read. The message carries the area name, so a log shows which
                 ' property was read.
@@ -461,7 +461,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property AdsMessage As AdsMessage
+        Public Overrides ReadOnly Property AdsMessage As Providers.AdsMessage
             Get
                 ' Throws on every read, with the area name as the message.
                 Throw New NotImplementedException("AdsMessage")
@@ -480,13 +480,13 @@ Namespace Model.Providers.WebService
         ''' Every read throws, and nothing is cached. Check for this area before exposing it through
         ''' a generic provider path.
         ''' </summary>
-        Public Overrides ReadOnly Property TemporaryLicense As TemporaryLicense
+        Public Overrides ReadOnly Property TemporaryLicense As Providers.TemporaryLicense
             Get
                 Throw New NotImplementedException
             End Get
         End Property
 
-        Public Overrides ReadOnly Property TestResultItem As TestResultItem
+        Public Overrides ReadOnly Property TestResultItem As Providers.TestResultItem
             Get
                 ' Throws on every read. TestResultItem is unavailable here even though Test is
                 ' built and cached.
@@ -494,14 +494,14 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property EnvironmentStatisticsItem As EnvironmentStatisticsItem
+        Public Overrides ReadOnly Property EnvironmentStatisticsItem As Providers.EnvironmentStatisticsItem
             Get
                 ' Throws on every read, with the area name as the message.
                 Throw New NotImplementedException("EnvironmentStatisticsItem")
             End Get
         End Property
 
-        Public Overrides ReadOnly Property LogExceptionItem As LogExceptionItem
+        Public Overrides ReadOnly Property LogExceptionItem As Providers.LogExceptionItem
             Get
                 ' Throws on every read, with no message. LogException works, but this item area
                 ' does not.
@@ -509,21 +509,21 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property Price As Price
+        Public Overrides ReadOnly Property Price As Providers.Price
             Get
                 ' Throws on every read, with the area name as the message.
                 Throw New NotImplementedException("Price")
             End Get
         End Property
 
-        Public Overrides ReadOnly Property UpgradeTimeSlot As UpgradeTimeSlot
+        Public Overrides ReadOnly Property UpgradeTimeSlot As Providers.UpgradeTimeSlot
             Get
                 ' Throws on every read, with the area name as the message.
                 Throw New NotImplementedException("UpgradeTimeSlot")
             End Get
         End Property
 
-        Public Overrides ReadOnly Property CustomerUpgrade As CustomerUpgrade
+        Public Overrides ReadOnly Property CustomerUpgrade As Providers.CustomerUpgrade
             Get
                 ' Throws on every read, with the area name as the message.
                 Throw New NotImplementedException("CustomerUpgrade")
@@ -538,7 +538,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property Version As Version
+        Public Overrides ReadOnly Property Version As Providers.Version
             Get
                 ' Throws on every read. The message is the area name, not a version value.
                 Throw New NotImplementedException("Version")
@@ -554,21 +554,21 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property ReportCustomer As ReportCustomer
+        Public Overrides ReadOnly Property ReportCustomer As Providers.ReportCustomer
             Get
                 ' Throws on every read. Report works, but ReportCustomer does not.
                 Throw New NotImplementedException("ReportCustomer")
             End Get
         End Property
 
-        Public Overrides ReadOnly Property ReportVersion As ReportVersion
+        Public Overrides ReadOnly Property ReportVersion As Providers.ReportVersion
             Get
                 ' Throws on every read, with the area name as the message.
                 Throw New NotImplementedException("ReportVersion")
             End Get
         End Property
 
-        Public Overrides ReadOnly Property ReportDownloadsLog As ReportDownloadsLog
+        Public Overrides ReadOnly Property ReportDownloadsLog As Providers.ReportDownloadsLog
             Get
                 ' Throws on every read, with the area name as the message.
                 Throw New NotImplementedException("ReportDownloadsLog")
@@ -645,7 +645,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property DocumentKey As DocumentKey
+        Public Overrides ReadOnly Property DocumentKey As Providers.DocumentKey
             Get
                 ' Throws on every read, with no message.
                 Throw New NotImplementedException
@@ -850,7 +850,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property CheckInParameters As CheckInParameters
+        Public Overrides ReadOnly Property CheckInParameters As Providers.CheckInParameters
             Get
                 ' Built on first read and cached like the workflow areas around it.
                 If _CheckInParameters Is Nothing Then _CheckInParameters = New CheckInParameters(Me)

@@ -435,7 +435,7 @@ Namespace Model.Providers.WebService
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property LinkedPicture As LinkedPicture
+		Public Overrides ReadOnly Property LinkedPicture As Providers.LinkedPicture
 			Get
 				If Me._LinkedPicture Is Nothing Then
 					' Providers.Webservice and Providers.WebService differ only in case. Visual
@@ -725,7 +725,7 @@ Namespace Model.Providers.WebService
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Feature As Feature
+		Public Overrides ReadOnly Property Feature As Providers.Feature
 			Get
 				If _Feature Is Nothing Then
 					_Feature = New Providers.Webservice.Feature(Me)
@@ -745,7 +745,7 @@ Namespace Model.Providers.WebService
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property CustomImage As CustomImage
+		Public Overrides ReadOnly Property CustomImage As Providers.CustomImage
 			Get
 				If _CustomImage Is Nothing Then
 					_CustomImage = New Providers.Webservice.CustomImage(Me)

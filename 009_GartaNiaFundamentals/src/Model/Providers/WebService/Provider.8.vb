@@ -46,13 +46,13 @@ Namespace Model.Providers.WebService
 
 #Region "Properties from base"
 
-		Public Overrides ReadOnly Property UpdateInfo As UpdateInfo
+		Public Overrides ReadOnly Property UpdateInfo As Providers.UpdateInfo
 			Get
 				Throw New NotImplementedException("UpdateInfo")
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property InstallationHistory As InstallationHistory
+		Public Overrides ReadOnly Property InstallationHistory As Providers.InstallationHistory
 			Get
 				Throw New NotImplementedException("InstallationHistory")
 			End Get

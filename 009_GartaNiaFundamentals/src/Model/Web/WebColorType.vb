@@ -1,0 +1,13 @@
+Namespace Model.Web
+    ''' <summary>
+    ''' SKELETON
+    ''' </summary>
+    Public Class WebColorType
+        Inherits GartaNiaObject
+
+        Public Sub New(ByVal provider As Provider)
+            MyBase.New(provider)
+        End Sub
+
+    End Class
+End Namespace
