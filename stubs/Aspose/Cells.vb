@@ -60,7 +60,7 @@ Namespace Aspose.Cells
         Friend Row As Integer
         Friend Column As Integer
         Friend Style As Style
-        Public ReadOnly Property Value As Object
+        Friend ReadOnly Property Value As Object
 
         Friend Sub New(row As Integer, column As Integer)
             Me.Row = row
@@ -139,7 +139,7 @@ Namespace Aspose.Cells
     End Class
 
     Public Class Worksheet
-        Public Property Name As String
+        Friend Name As String
         Public ReadOnly Property Cells As New Cells()
         Public ReadOnly Property PageSetup As New StandIn.PageSetup()
 

@@ -161,13 +161,10 @@ Namespace Aspose.Email
             End Using
         End Function
 
-        Public Property Subject As String
+        Public ReadOnly Property Subject As String
             Get
                 Return If(Mime.Subject, String.Empty)
             End Get
-            Set(value As String)
-                Mime.Subject = value
-            End Set
         End Property
 
         ''' <summary>The sent date in UTC; DateTime.MinValue when the message has none.</summary>

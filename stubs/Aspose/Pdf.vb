@@ -342,15 +342,13 @@ Namespace Aspose.Pdf
     ''' <summary>The plain flow layout: paragraphs top to bottom, tables row by row, images by operators.</summary>
     Friend Module Layout
         Friend Const LineFactor As Double = 1.25
-        Private ReadOnly MeasureLock As New Object
-        Private _Measure As PxD.XGraphics
+        <ThreadStatic> Private _Measure As PxD.XGraphics
 
+        ''' <summary>A measuring context per thread, since reports may be made on several threads at once.</summary>
         Friend Function Measure() As PxD.XGraphics
             PlainRender.EnsureFonts()
-            SyncLock MeasureLock
-                If _Measure Is Nothing Then _Measure = PxD.XGraphics.CreateMeasureContext(New PxD.XSize(2000, 2000), PxD.XGraphicsUnit.Point, PxD.XPageDirection.Downwards)
-                Return _Measure
-            End SyncLock
+            If _Measure Is Nothing Then _Measure = PxD.XGraphics.CreateMeasureContext(New PxD.XSize(2000, 2000), PxD.XGraphicsUnit.Point, PxD.XPageDirection.Downwards)
+            Return _Measure
         End Function
 
         Friend Function FontOf(state As Text.TextState) As PxD.XFont
@@ -915,7 +913,7 @@ Namespace Aspose.Pdf.StandIn
     End Class
 
     Public Class PdfFont
-        Public ReadOnly Property Name As String
+        Friend ReadOnly Name As String
         Friend Sub New(name As String)
             Me.Name = name
         End Sub
@@ -1043,11 +1041,9 @@ End Namespace
 Namespace Aspose.Pdf.Devices
 
     Public Class Resolution
-        Public ReadOnly Property X As Integer
-        Public ReadOnly Property Y As Integer
+        Friend ReadOnly X As Integer
         Public Sub New(value As Integer)
             X = value
-            Y = value
         End Sub
     End Class
 
@@ -1126,16 +1122,31 @@ Namespace Aspose.Pdf.Facades
             _Destination = outputFile
         End Sub
 
+        ''' <summary>With the owner password the file is rewritten unencrypted; with the user (open) password
+        ''' its pages are imported into a new, unencrypted file. A wrong password gives False.</summary>
         Public Function DecryptFile(password As String) As Boolean
-            Dim doc As Px.PdfDocument
             Try
-                doc = PdfSharp.Pdf.IO.PdfReader.Open(_Source, password, PdfSharp.Pdf.IO.PdfDocumentOpenMode.Modify)
+                Using doc = PdfSharp.Pdf.IO.PdfReader.Open(_Source, password, PdfSharp.Pdf.IO.PdfDocumentOpenMode.Modify)
+                    doc.SecurityHandler.SetEncryptionToNoneAndResetPasswords()
+                    doc.Save(_Destination)
+                End Using
+                Return True
+            Catch ex As PdfSharp.Pdf.IO.PdfReaderException
+            End Try
+            Dim source As Px.PdfDocument
+            Try
+                source = PdfSharp.Pdf.IO.PdfReader.Open(_Source, password, PdfSharp.Pdf.IO.PdfDocumentOpenMode.Import)
             Catch ex As PdfSharp.Pdf.IO.PdfReaderException
                 Return False
             End Try
-            Using doc
-                doc.SecurityHandler.SetEncryptionToNoneAndResetPasswords()
-                doc.Save(_Destination)
+            Using source
+                Using copy As New Px.PdfDocument()
+                    copy.Info.Title = source.Info.Title
+                    For Each page In source.Pages
+                        copy.AddPage(page)
+                    Next
+                    copy.Save(_Destination)
+                End Using
             End Using
             Return True
         End Function

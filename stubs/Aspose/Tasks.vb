@@ -23,7 +23,7 @@ Namespace Aspose.Tasks
     End Class
 
     Public Class Calendar
-        Public ReadOnly Property Name As String
+        Friend ReadOnly Name As String
         Friend Sub New(name As String)
             Me.Name = name
         End Sub

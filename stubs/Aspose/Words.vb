@@ -724,7 +724,7 @@ Namespace Aspose.Words.Saving
     End Class
 
     Public Class SaveOutputParameters
-        Public ReadOnly Property ContentType As String
+        Friend ReadOnly ContentType As String
         Friend Sub New(contentType As String)
             Me.ContentType = contentType
         End Sub

@@ -6,6 +6,13 @@ Namespace DevComponents.AdvTree
     ''' <summary>A tree of nodes, with optional columns.</summary>
     Public Class AdvTree
         Inherits TreeView
+        Implements ISupportInitialize
+
+        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+        End Sub
+
+        Public Sub EndInit() Implements ISupportInitialize.EndInit
+        End Sub
 
         Private ReadOnly _nodes As NodeCollection
         Private _syncing As Boolean
@@ -15,14 +22,11 @@ Namespace DevComponents.AdvTree
         Public Event SelectionChanged As EventHandler
         Public Shadows Event AfterExpand As AdvTreeNodeEventHandler
         Public Shadows Event BeforeExpand As AdvTreeNodeCancelEventHandler
-        Public Shadows Event AfterCollapse As AdvTreeNodeEventHandler
-        Public Shadows Event BeforeCollapse As AdvTreeNodeCancelEventHandler
         Public Shadows Event AfterCheck As AdvTreeCellEventHandler
         Public Shadows Event BeforeCheck As AdvTreeCellBeforeCheckEventHandler
         Public Event NodeClick As TreeNodeMouseEventHandler
         Public Event NodeDoubleClick As TreeNodeMouseEventHandler
         Public Event NodeMouseDown As TreeNodeMouseEventHandler
-        Public Event NodeMouseUp As TreeNodeMouseEventHandler
 
         Public Sub New()
             _nodes = New NodeCollection(Me, Nothing)
@@ -39,8 +43,6 @@ Namespace DevComponents.AdvTree
         Public ReadOnly Property Styles As New ElementStyleCollection
         Public Property BackgroundStyle As New DevComponents.DotNetBar.ElementStyle
         Public Property NodeStyle As DevComponents.DotNetBar.ElementStyle
-        Public Property NodeStyleSelected As DevComponents.DotNetBar.ElementStyle
-        Public Property CellStyleSelected As DevComponents.DotNetBar.ElementStyle
         Public Property NodesConnector As New NodeConnector
         Public Property LicenseKey As String = ""
         Public Property AllowExternalDrop As Boolean
@@ -48,11 +50,7 @@ Namespace DevComponents.AdvTree
         Public Property ExpandWidth As Integer
         Public Property ExpandButtonType As eExpandButtonType
         Public Property SelectionBoxStyle As eSelectionStyle
-        Public Property GridRowLines As Boolean
-        Public Property GridColumnLines As Boolean
-        Public Property MultiSelect As Boolean
-        Public Property CellEdit As Boolean
-        Public Property DragDropNodeCopyEnabled As Boolean
+        Public Property SelectionBox As Boolean = True
 
         Public Property ColumnsVisible As Boolean = True
 
@@ -84,14 +82,6 @@ Namespace DevComponents.AdvTree
 
         Public Shadows Function GetNodeAt(p As Point) As Node
             Return NodeOf(MyBase.GetNodeAt(p))
-        End Function
-
-        Public Function FindNodeByName(name As String) As Node
-            Return Find(_nodes, Function(n) n.Name = name)
-        End Function
-
-        Public Function FindNodeByText(text As String) As Node
-            Return Find(_nodes, Function(n) n.Text = text)
         End Function
 
         Public Function FindNodeByDataKey(key As Object) As Node
@@ -141,23 +131,11 @@ Namespace DevComponents.AdvTree
             RaiseEvent AfterExpand(Me, New AdvTreeNodeEventArgs(ActionOf(e.Action), NodeOf(e.Node)))
         End Sub
 
-        Protected Overrides Sub OnBeforeCollapse(e As TreeViewCancelEventArgs)
-            MyBase.OnBeforeCollapse(e)
-            Dim args As New AdvTreeNodeCancelEventArgs(ActionOf(e.Action), NodeOf(e.Node))
-            RaiseEvent BeforeCollapse(Me, args)
-            e.Cancel = e.Cancel OrElse args.Cancel
-        End Sub
-
-        Protected Overrides Sub OnAfterCollapse(e As TreeViewEventArgs)
-            MyBase.OnAfterCollapse(e)
-            RaiseEvent AfterCollapse(Me, New AdvTreeNodeEventArgs(ActionOf(e.Action), NodeOf(e.Node)))
-        End Sub
-
         Protected Overrides Sub OnBeforeCheck(e As TreeViewCancelEventArgs)
             MyBase.OnBeforeCheck(e)
             Dim n = NodeOf(e.Node)
             If n Is Nothing Then Return
-            Dim args As New AdvTreeCellBeforeCheckEventArgs(n.Cells(0), ActionOf(e.Action), If(e.Node.Checked, CheckState.Unchecked, CheckState.Checked))
+            Dim args As New AdvTreeCellBeforeCheckEventArgs(n.Cells(0), ActionOf(e.Action))
             RaiseEvent BeforeCheck(Me, args)
             e.Cancel = e.Cancel OrElse args.Cancel
         End Sub
@@ -188,11 +166,6 @@ Namespace DevComponents.AdvTree
             End If
         End Sub
 
-        Protected Overrides Sub OnMouseUp(e As MouseEventArgs)
-            MyBase.OnMouseUp(e)
-            Dim t = MyBase.GetNodeAt(e.X, e.Y)
-            If t IsNot Nothing Then RaiseEvent NodeMouseUp(Me, New TreeNodeMouseEventArgs(NodeOf(t), e.Button, e.Clicks, e.Delta, e.X, e.Y))
-        End Sub
 
         Private Shared Function ActionOf(a As TreeViewAction) As eTreeAction
             Select Case a
@@ -279,13 +252,11 @@ Namespace DevComponents.AdvTree
         Public Property Tag As Object
         Public Property DataKey As Object
         Public Property Editable As Boolean = True
-        Public Property Selectable As Boolean = True
         Public Property Style As DevComponents.DotNetBar.ElementStyle
         Public Property StyleExpanded As DevComponents.DotNetBar.ElementStyle
         Public Property StyleMouseOver As DevComponents.DotNetBar.ElementStyle
         Public Property StyleSelected As DevComponents.DotNetBar.ElementStyle
         Public Property ExpandVisibility As eNodeExpandVisibility
-        Public Property ImageExpanded As Image
         Public Property DragDropEnabled As Boolean = True
 
         Public Property DataKeyString As String
@@ -390,18 +361,6 @@ Namespace DevComponents.AdvTree
             End Get
         End Property
 
-        Public ReadOnly Property FirstNode As Node
-            Get
-                Return If(_nodes.Count > 0, _nodes(0), Nothing)
-            End Get
-        End Property
-
-        Public ReadOnly Property LastNode As Node
-            Get
-                Return If(_nodes.Count > 0, _nodes(_nodes.Count - 1), Nothing)
-            End Get
-        End Property
-
         Public ReadOnly Property NextNode As Node
             Get
                 Dim i = Index
@@ -440,9 +399,6 @@ Namespace DevComponents.AdvTree
             _view.Expand()
         End Sub
 
-        Public Sub ExpandAll()
-            _view.ExpandAll()
-        End Sub
 
         Public Sub Collapse()
             _view.Collapse()
@@ -456,9 +412,6 @@ Namespace DevComponents.AdvTree
             _view.Collapse(False)
         End Sub
 
-        Public Sub Toggle()
-            _view.Toggle()
-        End Sub
 
         Public Sub EnsureVisible()
             _view.EnsureVisible()
@@ -504,13 +457,6 @@ Namespace DevComponents.AdvTree
             Next
         End Sub
 
-        Public Function DeepCopy() As Node
-            Dim c = Copy()
-            For Each n As Node In _nodes
-                c.Nodes.Add(n.DeepCopy())
-            Next
-            Return c
-        End Function
 
         Public Function Copy() As Node
             Dim c As New Node(Text)
@@ -647,7 +593,6 @@ Namespace DevComponents.AdvTree
 
         Public Sub New(text As String, style As DevComponents.DotNetBar.ElementStyle)
             Me.New(text)
-            Me.StyleNormal = style
         End Sub
 
         Friend Property Owner As Node
@@ -667,7 +612,6 @@ Namespace DevComponents.AdvTree
         Public Property Tooltip As String = ""
         Public Property Editable As Boolean = True
         Public Property Visible As Boolean = True
-        Public Property StyleNormal As DevComponents.DotNetBar.ElementStyle
         Public Property StyleSelected As DevComponents.DotNetBar.ElementStyle
         Public Property StyleMouseOver As DevComponents.DotNetBar.ElementStyle
         Public ReadOnly Property Images As New CellImages
@@ -691,7 +635,6 @@ Namespace DevComponents.AdvTree
     ''' <summary>The images of a cell.</summary>
     Public Class CellImages
         Public Property Image As Image
-        Public Property ImageExpanded As Image
         Public Property ImageIndex As Integer = -1
     End Class
 
@@ -756,7 +699,6 @@ Namespace DevComponents.AdvTree
         Public Property StretchToFill As Boolean
         Public Property Visible As Boolean = True
         Public Property Tag As Object
-        Public Property SortingEnabled As Boolean = True
         Public ReadOnly Property Width As New ColumnWidth
     End Class
 
@@ -829,17 +771,10 @@ Namespace DevComponents.AdvTree
     ''' <summary>Event data sent before a cell's check changes.</summary>
     Public Class AdvTreeCellBeforeCheckEventArgs
         Inherits AdvTreeCellEventArgs
-        Public Sub New(cell As Cell, action As eTreeAction, newCheckState As CheckState)
+        Public Sub New(cell As Cell, action As eTreeAction)
             MyBase.New(action, cell)
-            Me.NewCheckState = newCheckState
         End Sub
         Public Property Cancel As Boolean
-        Public ReadOnly Property NewCheckState As CheckState
-        Public ReadOnly Property NewChecked As Boolean
-            Get
-                Return NewCheckState = CheckState.Checked
-            End Get
-        End Property
     End Class
 
     ''' <summary>Mouse event data naming the node under the mouse.</summary>
@@ -852,16 +787,5 @@ Namespace DevComponents.AdvTree
         Public ReadOnly Property Node As Node
     End Class
 
-    ''' <summary>Event data of a drag and drop of nodes.</summary>
-    Public Class TreeDragDropEventArgs
-        Inherits AdvTreeNodeCancelEventArgs
-        Public Sub New(action As eTreeAction, node As Node, oldParent As Node, newParent As Node)
-            MyBase.New(action, node)
-            Me.OldParentNode = oldParent
-            Me.NewParentNode = newParent
-        End Sub
-        Public ReadOnly Property OldParentNode As Node
-        Public Property NewParentNode As Node
-    End Class
 
 End Namespace

@@ -7,7 +7,13 @@ Namespace DevComponents.DotNetBar
     <ToolboxItem(False)>
     Public Class ItemControl
         Inherits FlowLayoutPanel
-        Implements IItemHost
+        Implements IItemHost, ISupportInitialize
+
+        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+        End Sub
+
+        Public Sub EndInit() Implements ISupportInitialize.EndInit
+        End Sub
 
         Private ReadOnly _items As SubItemsCollection
 
@@ -47,9 +53,6 @@ Namespace DevComponents.DotNetBar
             ItemHost.Fill(Me, _items)
         End Sub
 
-        Public Function GetItem(name As String) As BaseItem
-            Return FindItem(_items, name)
-        End Function
 
         Friend Shared Function FindItem(items As IEnumerable(Of BaseItem), name As String) As BaseItem
             For Each i In items
@@ -78,7 +81,6 @@ Namespace DevComponents.DotNetBar
         Public Property CloseSingleTab As Boolean
         Public Property DockOffset As Integer
         Public Property DockSide As eDockSide
-        Public Property DockLine As Integer
         Public Property GrabHandleStyle As eGrabHandleStyle
         Public Property IsMaximized As Boolean
         Public Property LayoutType As eLayoutType
@@ -101,25 +103,6 @@ Namespace DevComponents.DotNetBar
             Me.New()
             container.Add(Me)
         End Sub
-
-        Public Sub SetContextMenuEx(control As Control, item As BaseItem)
-            Dim p = TryCast(item, PopupItem)
-            If control Is Nothing Then Return
-            If p Is Nothing Then
-                control.ContextMenuStrip = Nothing
-                Return
-            End If
-            Dim cms As New ContextMenuStrip()
-            AddHandler cms.Opening, Sub(s, e)
-                                        e.Cancel = True
-                                        p.Popup(Cursor.Position)
-                                    End Sub
-            control.ContextMenuStrip = cms
-        End Sub
-
-        Public Function GetContextMenuEx(control As Control) As BaseItem
-            Return Nothing
-        End Function
 
         Public Overrides Sub RecalcLayout()
         End Sub
@@ -171,8 +154,6 @@ Namespace DevComponents.DotNetBar
             AutoCheckOnClick = False
         End Sub
 
-        Public Property NotificationMarkSize As Integer
-        Public Property NotificationMarkText As String = ""
 
         Public Property Panel As RibbonPanel
             Get
@@ -204,7 +185,13 @@ Namespace DevComponents.DotNetBar
     ''' <summary>A ribbon: a strip of tabs, the quick access items and the panel of the selected tab.</summary>
     Public Class RibbonControl
         Inherits ContainerControl
-        Implements IItemHost
+        Implements IItemHost, ISupportInitialize
+
+        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+        End Sub
+
+        Public Sub EndInit() Implements ISupportInitialize.EndInit
+        End Sub
 
         Private ReadOnly _strip As New RibbonStrip With {.Dock = DockStyle.Top, .AutoSize = True}
         Private ReadOnly _items As SubItemsCollection
@@ -387,7 +374,6 @@ Namespace DevComponents.DotNetBar
 
     ''' <summary>Root of the document layout of a dock site.</summary>
     Public Class DocumentBaseContainer
-        Public Property LayoutBounds As Rectangle
     End Class
 
     ''' <summary>Holds the bars or containers laid out side by side.</summary>
@@ -417,7 +403,6 @@ Namespace DevComponents.DotNetBar
 
         Public Sub New(bar As Bar, width As Integer, height As Integer)
             Me.Bar = bar
-            LayoutBounds = New Rectangle(0, 0, width, height)
         End Sub
     End Class
 
@@ -459,7 +444,6 @@ Namespace DevComponents.DotNetBar
         Public Property LeftDockSite As DockSite
         Public Property RightDockSite As DockSite
         Public Property TopDockSite As DockSite
-        Public Property FillDockSite As DockSite
         Public Property ToolbarBottomDockSite As DockSite
         Public Property ToolbarLeftDockSite As DockSite
         Public Property ToolbarRightDockSite As DockSite

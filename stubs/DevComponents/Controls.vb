@@ -167,7 +167,6 @@ Namespace DevComponents.DotNetBar
     Public Class ExpandableSplitter
         Inherits Splitter
 
-        Public Event ExpandedChanged As EventHandler
         Private _expanded As Boolean = True
 
         Public Property ExpandableControl As Control
@@ -204,7 +203,6 @@ Namespace DevComponents.DotNetBar
                 If _expanded = value Then Return
                 _expanded = value
                 If ExpandableControl IsNot Nothing Then ExpandableControl.Visible = value
-                RaiseEvent ExpandedChanged(Me, EventArgs.Empty)
             End Set
         End Property
 
@@ -246,7 +244,6 @@ Namespace DevComponents.DotNetBar
         Public Property Checked As Boolean
         Public Property Enabled As Boolean = True
         Public Property Image As Image
-        Public Property Parameter As Object
 
         ''' <summary>Raises Executed with the item that ran the command as sender.</summary>
         Public Sub Execute(source As Object)
@@ -270,7 +267,6 @@ Namespace DevComponents.DotNetBar
 
         Private Shared _style As eStyle
         Private Shared _tint As Color = Color.Empty
-        Public Shared Event StyleChanged As EventHandler
 
         Public Sub New()
         End Sub
@@ -285,7 +281,6 @@ Namespace DevComponents.DotNetBar
             End Get
             Set(value As eStyle)
                 _style = value
-                RaiseEvent StyleChanged(Nothing, EventArgs.Empty)
             End Set
         End Property
 
@@ -295,7 +290,6 @@ Namespace DevComponents.DotNetBar
             End Get
             Set(value As Color)
                 _tint = value
-                RaiseEvent StyleChanged(Nothing, EventArgs.Empty)
             End Set
         End Property
 
@@ -310,14 +304,6 @@ Namespace DevComponents.DotNetBar
             End Set
         End Property
 
-        Public Property ManagerColorTint As Color
-            Get
-                Return ColorTint
-            End Get
-            Set(value As Color)
-                ColorTint = value
-            End Set
-        End Property
 
         Public Property MetroColorParameters As Metro.ColorTables.MetroColorGeneratorParameters
             Get
@@ -331,7 +317,6 @@ Namespace DevComponents.DotNetBar
         Public Shared Sub ChangeStyle(newStyle As eStyle, blendColor As Color)
             _style = newStyle
             _tint = blendColor
-            RaiseEvent StyleChanged(Nothing, EventArgs.Empty)
         End Sub
     End Class
 
@@ -339,15 +324,7 @@ Namespace DevComponents.DotNetBar
     Public Class Office2007Form
         Inherits Form
 
-        Public Property EnableGlass As Boolean
-        Public Property ShowCustomizeMenuButton As Boolean
         Public Property TitleText As String = ""
-        Public Property BottomLeftCornerSize As Integer
-        Public Property BottomRightCornerSize As Integer
-        Public Property FlattenMDIBorder As Boolean
-        Public Property RenderFormIcon As Boolean
-        Public Property RenderFormText As Boolean
-        Public Property CaptionFont As Font
     End Class
 
     ''' <summary>A form that hosts a ribbon.</summary>

@@ -2,24 +2,31 @@
 ' ListViewEx, ProgressBarX, ReflectionLabel), each derived from the nearest WinForms control.
 Namespace DevComponents.DotNetBar.Controls
 
-    ''' <summary>A text box with a watermark and an optional custom button.</summary>
+    ''' <summary>A text box with an optional custom button inside its right edge.</summary>
     Public Class TextBoxX
         Inherits TextBox
 
+        Private ReadOnly _button As New Button With {.Dock = DockStyle.Right, .Width = 20, .Visible = False, .Cursor = Cursors.Default, .FlatStyle = FlatStyle.Flat}
+        Private Shared ReadOnly _tips As New ToolTip
+
         Public Event ButtonCustomClick As EventHandler
+
+        Public Sub New()
+            _button.FlatAppearance.BorderSize = 0
+            Controls.Add(_button)
+            AddHandler _button.Click, Sub(s, e) RaiseEvent ButtonCustomClick(Me, EventArgs.Empty)
+            AddHandler ButtonCustom.Changed, Sub(s, e)
+                                                 _button.Visible = ButtonCustom.Visible
+                                                 _button.Image = ButtonCustom.Image
+                                                 _tips.SetToolTip(_button, ButtonCustom.Tooltip)
+                                             End Sub
+        End Sub
 
         Public Property Border As New ElementStyle
         Public Property PreventEnterBeep As Boolean
         Public Property WatermarkEnabled As Boolean = True
         Public Property WatermarkText As String = ""
-        Public Property WatermarkColor As Color = SystemColors.GrayText
-        Public Property FocusHighlightEnabled As Boolean
-        Public Property ButtonCustom As New InputButtonSettings
-
-        ''' <summary>Raises ButtonCustomClick as when the custom button is pressed.</summary>
-        Public Sub PerformButtonCustomClick()
-            RaiseEvent ButtonCustomClick(Me, EventArgs.Empty)
-        End Sub
+        Public ReadOnly Property ButtonCustom As New InputButtonSettings
 
         Protected Overrides Sub OnKeyPress(e As KeyPressEventArgs)
             If PreventEnterBeep AndAlso e.KeyChar = ChrW(13) AndAlso Not Multiline Then e.Handled = True
@@ -30,11 +37,40 @@ Namespace DevComponents.DotNetBar.Controls
     ''' <summary>Settings of a button shown inside an input control.</summary>
     <TypeConverter(GetType(ExpandableObjectConverter))>
     Public Class InputButtonSettings
+        Private _visible As Boolean
+        Private _image As Image
+        Private _tooltip As String = ""
+        Friend Event Changed As EventHandler
+
         Public Property Visible As Boolean
+            Get
+                Return _visible
+            End Get
+            Set(value As Boolean)
+                _visible = value
+                RaiseEvent Changed(Me, EventArgs.Empty)
+            End Set
+        End Property
+
         Public Property Image As Image
-        Public Property Text As String = ""
-        Public Property Tooltip As String = ""
-        Public Property Enabled As Boolean = True
+            Get
+                Return _image
+            End Get
+            Set(value As Image)
+                _image = value
+                RaiseEvent Changed(Me, EventArgs.Empty)
+            End Set
+        End Property
+
+        Public Property Tooltip As String
+            Get
+                Return _tooltip
+            End Get
+            Set(value As String)
+                _tooltip = If(value, "")
+                RaiseEvent Changed(Me, EventArgs.Empty)
+            End Set
+        End Property
     End Class
 
     ''' <summary>A check box or radio button.</summary>
@@ -84,7 +120,6 @@ Namespace DevComponents.DotNetBar.Controls
         Public Property Style As eDotNetBarStyle
         Public Property WatermarkText As String = ""
         Public Property FocusCuesEnabled As Boolean = True
-        Public Property RenderBorder As Boolean
     End Class
 
     ''' <summary>A panel with a title; the title is the Text, shown by a GroupBox frame.</summary>
@@ -98,8 +133,6 @@ Namespace DevComponents.DotNetBar.Controls
         Public Property Style As New ElementStyle
         Public Property StyleMouseDown As New ElementStyle
         Public Property StyleMouseOver As New ElementStyle
-        Public Property TitleImage As Image
-        Public Property IsShadowEnabled As Boolean
     End Class
 
     ''' <summary>A data grid view.</summary>
@@ -108,8 +141,6 @@ Namespace DevComponents.DotNetBar.Controls
 
         Public Property HighlightSelectedColumnHeaders As Boolean = True
         Public Property PaintEnhancedSelection As Boolean = True
-        Public Property SelectAllSignVisible As Boolean = True
-        Public Property UseCustomBackgroundColor As Boolean
     End Class
 
     ''' <summary>A grid column of buttons.</summary>
@@ -127,7 +158,6 @@ Namespace DevComponents.DotNetBar.Controls
 
         Public Property Border As New ElementStyle
         Public Property DisabledBackColor As Color = Color.Empty
-        Public Property ColumnHeaderFont As Font
     End Class
 
     ''' <summary>A progress bar.</summary>

@@ -46,9 +46,6 @@ Namespace DevComponents.Editors
 
         Public Property BackgroundStyle As New DevComponents.DotNetBar.ElementStyle
         Public Property WatermarkText As String = ""
-        Public Property DisplayFormat As String = ""
-        Public Property ButtonClear As New DevComponents.DotNetBar.Controls.InputButtonSettings
-        Public Property ButtonFreeText As New DevComponents.DotNetBar.Controls.InputButtonSettings
 
         Public Property ShowUpDown As Boolean
             Get
@@ -59,7 +56,6 @@ Namespace DevComponents.Editors
             End Set
         End Property
 
-        Public Property AllowEmptyState As Boolean
     End Class
 
     ''' <summary>A whole-number input.</summary>
@@ -146,11 +142,8 @@ Namespace DevComponents.Editors.DateTimeAdv
         Inherits DateTimePicker
 
         Public Property BackgroundStyle As New DevComponents.DotNetBar.ElementStyle
-        Public Property ButtonDropDown As New DevComponents.DotNetBar.Controls.InputButtonSettings
-        Public Property ButtonClear As New DevComponents.DotNetBar.Controls.InputButtonSettings
         Public Property WatermarkText As String = ""
         Public Property IsEmpty As Boolean
-        Public Property AllowEmptyState As Boolean = True
         Public Property ShowUpDown As Boolean
         Public Property Style As DevComponents.DotNetBar.eDotNetBarStyle
 

@@ -146,6 +146,7 @@ Namespace DevComponents.DotNetBar
         End Sub
 
         Public Property GlobalName As String = ""
+        Public Property GlobalItem As Boolean
         Public Property Category As String = ""
         Public Property BeginGroup As Boolean
         Public Property Stretch As Boolean
@@ -157,7 +158,6 @@ Namespace DevComponents.DotNetBar
         Public Property CommandParameter As Object
         Public Property Cursor As Cursor
         Public Property ContainerControl As Object
-        Public Property ClickAutoRepeat As Boolean
         Public ReadOnly Property Parent As BaseItem
         Friend HostControl As Control
 
@@ -352,12 +352,10 @@ Namespace DevComponents.DotNetBar
 
         Private _menu As ContextMenuStrip
         Public Event PopupOpen As EventHandler(Of PopupOpenEventArgs)
-        Public Event PopupClose As EventHandler
         Public Event PopupShowing As EventHandler
 
         Public Property PopupAnimation As ePopupAnimation
         Public Property PopupType As ePopupType
-        Public Property PopupSide As ePopupSide
         Public Property AutoExpandOnClick As Boolean
         Public Property AutoCollapseOnClick As Boolean = True
         Public Property PopupWidth As Integer
@@ -381,11 +379,6 @@ Namespace DevComponents.DotNetBar
             Popup(New Point(x, y))
         End Sub
 
-        Public ReadOnly Property IsOnMenu As Boolean
-            Get
-                Return Parent IsNot Nothing
-            End Get
-        End Property
 
         Public Sub Popup(location As Point)
             Dim args As New PopupOpenEventArgs()
@@ -410,7 +403,6 @@ Namespace DevComponents.DotNetBar
                                              _container = Nothing
                                          End If
                                          OnExpandChange()
-                                         RaiseEvent PopupClose(Me, EventArgs.Empty)
                                      End Sub
             Expanded = True
             OnExpandChange()
@@ -486,6 +478,21 @@ Namespace DevComponents.DotNetBar
         Public Property HotForeColor As Color = Color.Empty
         Public Property ImageFixedSize As Size
         Public Property RibbonWordWrap As Boolean = True
+        Public Property SplitButton As Boolean
+        Public Property NotificationMarkText As String = ""
+        Public Property NotificationMarkSize As Integer
+        Public Property NotificationMarkOffset As Point
+        Private _fontBold As Boolean
+
+        Public Property FontBold As Boolean
+            Get
+                Return _fontBold
+            End Get
+            Set(value As Boolean)
+                _fontBold = value
+                UpdateView()
+            End Set
+        End Property
         Public Property CustomColorName As String = ""
         Public Property HotTrackingStyle As eHotTrackingStyle
         Public Property ImagePaddingHorizontal As Integer
@@ -527,6 +534,7 @@ Namespace DevComponents.DotNetBar
             MyBase.UpdateView()
             If View IsNot Nothing Then
                 View.BackColor = If(_checked, SystemColors.ControlDark, Color.Transparent)
+                If View.Font.Bold <> _fontBold Then View.Font = New Font(View.Font, If(_fontBold, FontStyle.Bold, FontStyle.Regular))
                 If TypeOf View Is Button AndAlso ImagePosition = eImagePosition.Top Then
                     DirectCast(View, Button).TextImageRelation = TextImageRelation.ImageAboveText
                 End If
@@ -683,7 +691,6 @@ Namespace DevComponents.DotNetBar
 
         Private _checked As Boolean
         Public Event CheckedChanged As EventHandler(Of CheckBoxChangeEventArgs)
-        Public Event CheckedChanging As EventHandler(Of CheckBoxChangeEventArgs)
 
         Public Property CheckBoxStyle As eCheckBoxStyle
 
@@ -703,8 +710,6 @@ Namespace DevComponents.DotNetBar
             Set(value As Boolean)
                 If _checked = value Then Return
                 Dim args As New CheckBoxChangeEventArgs(Me, value, eEventSource.Code)
-                RaiseEvent CheckedChanging(Me, args)
-                If args.Cancel Then Return
                 _checked = value
                 If View IsNot Nothing Then DirectCast(View, CheckBox).Checked = value
                 RaiseEvent CheckedChanged(Me, args)
@@ -742,11 +747,9 @@ Namespace DevComponents.DotNetBar
 
         Private ReadOnly _combo As New Controls.ComboBoxEx With {.DropDownStyle = ComboBoxStyle.DropDownList}
         Public Event SelectedIndexChanged As EventHandler
-        Public Event ComboBoxTextChanged As EventHandler
 
         Public Sub New()
             AddHandler _combo.SelectedIndexChanged, Sub(s, e) RaiseEvent SelectedIndexChanged(Me, e)
-            AddHandler _combo.TextChanged, Sub(s, e) RaiseEvent ComboBoxTextChanged(Me, e)
         End Sub
 
         Public ReadOnly Property ComboBoxEx As Controls.ComboBoxEx

@@ -10,10 +10,6 @@ Namespace DevComponents.DotNetBar
         Private ReadOnly _footer As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .AutoSize = True, .FlowDirection = FlowDirection.RightToLeft}
         Private _selected As WizardPage
 
-        Public Event CancelButtonClick As CancelEventHandler
-        Public Event FinishButtonClick As CancelEventHandler
-        Public Event WizardPageChanged As EventHandler
-
         Public Sub New()
             BackButtonControl = New ButtonX With {.Text = "< Back", .AutoSize = True}
             NextButtonControl = New ButtonX With {.Text = "Next >", .AutoSize = True}
@@ -23,7 +19,6 @@ Namespace DevComponents.DotNetBar
             Controls.Add(_footer)
             AddHandler BackButtonControl.Click, Sub(s, e) Navigate(-1)
             AddHandler NextButtonControl.Click, Sub(s, e) Navigate(1)
-            AddHandler FinishButtonControl.Click, AddressOf FinishClicked
             AddHandler CancelButtonControl.Click, AddressOf CancelClicked
             AddHandler _pages.Changed, AddressOf PagesChanged
         End Sub
@@ -100,32 +95,20 @@ Namespace DevComponents.DotNetBar
                 value.Dock = DockStyle.Fill
                 value.BringToFront()
                 UpdateButtons()
-                RaiseEvent WizardPageChanged(Me, EventArgs.Empty)
             End Set
         End Property
 
-        Public Property SelectedPageIndex As Integer
-            Get
-                Return _pages.IndexOf(_selected)
-            End Get
-            Set(value As Integer)
-                If value >= 0 AndAlso value < _pages.Count Then SelectedPage = _pages(value)
-            End Set
-        End Property
 
         ''' <summary>Enables and shows the buttons as the selected page asks.</summary>
         Friend Sub UpdateButtons()
             Dim p = _selected
             If p Is Nothing Then Return
             Dim i = _pages.IndexOf(p)
-            BackButtonControl.Enabled = State(p.BackButtonEnabled, i > 0)
+            BackButtonControl.Enabled = i > 0
             NextButtonControl.Enabled = State(p.NextButtonEnabled, i < _pages.Count - 1)
             FinishButtonControl.Enabled = State(p.FinishButtonEnabled, i = _pages.Count - 1)
-            CancelButtonControl.Enabled = State(p.CancelButtonEnabled, True)
             BackButtonControl.Visible = State(p.BackButtonVisible, True)
             NextButtonControl.Visible = State(p.NextButtonVisible, True)
-            FinishButtonControl.Visible = State(p.FinishButtonVisible, True)
-            CancelButtonControl.Visible = State(p.CancelButtonVisible, True)
         End Sub
 
         Private Shared Function State(s As eWizardButtonState, auto As Boolean) As Boolean
@@ -138,23 +121,13 @@ Namespace DevComponents.DotNetBar
 
         Private Sub Navigate(delta As Integer)
             If _selected Is Nothing Then Return
-            Dim args As New WizardCancelPageChangeEventArgs(_selected, Nothing)
-            If delta > 0 Then _selected.RaiseNextButtonClick(args) Else _selected.RaiseBackButtonClick(args)
-            If args.Cancel Then Return
-            Dim target = If(args.NewPage, If(SelectedPageIndex + delta >= 0 AndAlso SelectedPageIndex + delta < _pages.Count, _pages(SelectedPageIndex + delta), Nothing))
-            If target IsNot Nothing Then SelectedPage = target
+            Dim i = _pages.IndexOf(_selected) + delta
+            If i >= 0 AndAlso i < _pages.Count Then SelectedPage = _pages(i)
         End Sub
 
-        Private Sub FinishClicked(sender As Object, e As EventArgs)
-            Dim args As New CancelEventArgs
-            If _selected IsNot Nothing Then _selected.RaiseFinishButtonClick(args)
-            If Not args.Cancel Then RaiseEvent FinishButtonClick(Me, args)
-        End Sub
 
         Private Sub CancelClicked(sender As Object, e As EventArgs)
-            Dim args As New CancelEventArgs
-            If _selected IsNot Nothing Then _selected.RaiseCancelButtonClick(args)
-            If Not args.Cancel Then RaiseEvent CancelButtonClick(Me, args)
+            If _selected IsNot Nothing Then _selected.RaiseCancelButtonClick(New CancelEventArgs)
         End Sub
 
         Private Sub PagesChanged(sender As Object, e As EventArgs)
@@ -196,33 +169,18 @@ Namespace DevComponents.DotNetBar
         End Sub
     End Class
 
-    ''' <summary>Event data sent before a wizard changes its page.</summary>
-    Public Class WizardCancelPageChangeEventArgs
-        Inherits CancelEventArgs
-        Public Sub New(oldPage As WizardPage, newPage As WizardPage)
-            Me.OldPage = oldPage
-            Me.NewPage = newPage
-        End Sub
-        Public ReadOnly Property OldPage As WizardPage
-        Public Property NewPage As WizardPage
-    End Class
 
     ''' <summary>One page of a wizard.</summary>
     Public Class WizardPage
         Inherits ElementStylePanel
 
-        Private _next, _back, _finish, _cancel As eWizardButtonState
-        Private _nextVisible, _backVisible, _finishVisible, _cancelVisible As eWizardButtonState
+        Private _next, _finish As eWizardButtonState
+        Private _nextVisible, _backVisible As eWizardButtonState
         Friend Owner As Wizard
 
         Public Event CancelButtonClick As CancelEventHandler
-        Public Event FinishButtonClick As CancelEventHandler
-        Public Event NextButtonClick As EventHandler(Of WizardCancelPageChangeEventArgs)
-        Public Event BackButtonClick As EventHandler(Of WizardCancelPageChangeEventArgs)
 
         Public Property InteriorPage As Boolean = True
-        Public Property PageTitle As String = ""
-        Public Property PageDescription As String = ""
         Public Property HelpButtonVisible As eWizardButtonState
 
         Public Property NextButtonEnabled As eWizardButtonState
@@ -234,14 +192,6 @@ Namespace DevComponents.DotNetBar
             End Set
         End Property
 
-        Public Property BackButtonEnabled As eWizardButtonState
-            Get
-                Return _back
-            End Get
-            Set(value As eWizardButtonState)
-                _back = value : Changed()
-            End Set
-        End Property
 
         Public Property FinishButtonEnabled As eWizardButtonState
             Get
@@ -252,14 +202,6 @@ Namespace DevComponents.DotNetBar
             End Set
         End Property
 
-        Public Property CancelButtonEnabled As eWizardButtonState
-            Get
-                Return _cancel
-            End Get
-            Set(value As eWizardButtonState)
-                _cancel = value : Changed()
-            End Set
-        End Property
 
         Public Property NextButtonVisible As eWizardButtonState
             Get
@@ -279,23 +221,7 @@ Namespace DevComponents.DotNetBar
             End Set
         End Property
 
-        Public Property FinishButtonVisible As eWizardButtonState
-            Get
-                Return _finishVisible
-            End Get
-            Set(value As eWizardButtonState)
-                _finishVisible = value : Changed()
-            End Set
-        End Property
 
-        Public Property CancelButtonVisible As eWizardButtonState
-            Get
-                Return _cancelVisible
-            End Get
-            Set(value As eWizardButtonState)
-                _cancelVisible = value : Changed()
-            End Set
-        End Property
 
         Private Sub Changed()
             If Owner IsNot Nothing AndAlso Owner.SelectedPage Is Me Then Owner.UpdateButtons()
@@ -305,17 +231,8 @@ Namespace DevComponents.DotNetBar
             RaiseEvent CancelButtonClick(Me, e)
         End Sub
 
-        Friend Sub RaiseFinishButtonClick(e As CancelEventArgs)
-            RaiseEvent FinishButtonClick(Me, e)
-        End Sub
 
-        Friend Sub RaiseNextButtonClick(e As WizardCancelPageChangeEventArgs)
-            RaiseEvent NextButtonClick(Me, e)
-        End Sub
 
-        Friend Sub RaiseBackButtonClick(e As WizardCancelPageChangeEventArgs)
-            RaiseEvent BackButtonClick(Me, e)
-        End Sub
     End Class
 
     ''' <summary>A bar that shows the path of the selected node as a row of buttons.</summary>
@@ -352,11 +269,8 @@ Namespace DevComponents.DotNetBar
         Public Property FooterText As String = ""
         Public Property BodyText As String = ""
         Public Property BodyImage As Image
-        Public Property FooterImage As Image
         Public Property FooterVisible As Boolean = True
-        Public Property HeaderVisible As Boolean = True
         Public Property Color As eTooltipColor
-        Public Property CustomSize As Size
     End Class
 
     Public Enum eTooltipColor
@@ -376,7 +290,7 @@ Namespace DevComponents.DotNetBar
         End Sub
         Public Property Cancel As Boolean
         Public ReadOnly Property Source As Object
-        Public Property TooltipInfo As SuperTooltipInfo
+        Friend Property TooltipInfo As SuperTooltipInfo
         Public Property Location As Point
         Public Property Size As Size
     End Class
@@ -415,15 +329,10 @@ Namespace DevComponents.DotNetBar
             If c IsNot Nothing Then _tip.SetToolTip(c, If(info Is Nothing, Nothing, TextOf(info)))
         End Sub
 
-        Public Function GetSuperTooltip(source As Object) As SuperTooltipInfo
-            Dim info As SuperTooltipInfo = Nothing
-            _infos.TryGetValue(source, info)
-            Return info
-        End Function
 
         Private Shared Function TextOf(info As SuperTooltipInfo) As String
             Dim parts As New List(Of String)
-            If info.HeaderVisible AndAlso info.HeaderText <> "" Then parts.Add(info.HeaderText)
+            If info.HeaderText <> "" Then parts.Add(info.HeaderText)
             If info.BodyText <> "" Then parts.Add(info.BodyText)
             If info.FooterVisible AndAlso info.FooterText <> "" Then parts.Add(info.FooterText)
             Return String.Join(Environment.NewLine, parts)
@@ -437,7 +346,8 @@ Namespace DevComponents.DotNetBar
                 If item IsNot Nothing Then c = item.View
             End If
             If c Is Nothing Then Return
-            Dim info = If(GetSuperTooltip(source), DefaultTooltipSettings)
+            Dim info As SuperTooltipInfo = Nothing
+            If Not _infos.TryGetValue(source, info) Then info = DefaultTooltipSettings
             Dim p = If(PositionBelowControl, New Point(0, c.Height), Point.Empty)
             Dim args As New SuperTooltipEventArgs(source, info, c.PointToScreen(p))
             RaiseEvent BeforeTooltipDisplay(Me, args)
@@ -506,12 +416,6 @@ Namespace DevComponents.DotNetBar
 
         Public Shared Event LocalizeString As DotNetBarManagerLocalizeEventHandler
 
-        ''' <summary>Asks the handlers for the text of a key; returns the default when none gives one.</summary>
-        Public Shared Function GetText(key As String, defaultText As String) As String
-            Dim e As New LocalizeEventArgs With {.Key = key}
-            RaiseEvent LocalizeString(Nothing, e)
-            Return If(e.Handled AndAlso e.LocalizedValue IsNot Nothing, e.LocalizedValue, defaultText)
-        End Function
     End Class
 
 End Namespace

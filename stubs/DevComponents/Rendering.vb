@@ -45,14 +45,6 @@ Namespace DevComponents.DotNetBar.Rendering
 
     ''' <summary>The colours of the Office 2007 look.</summary>
     Public Class Office2007ColorTable
-        Public Sub New()
-        End Sub
-
-        Public Sub New(scheme As eOffice2007ColorScheme)
-            Me.InitialColorScheme = scheme
-        End Sub
-
-        Public Property InitialColorScheme As eOffice2007ColorScheme
         Public ReadOnly Property ButtonItemColors As New Office2007ButtonItemColorTableCollection
         Public ReadOnly Property DataGridView As New Office2007DataGridViewColorTable
     End Class

@@ -53,7 +53,6 @@ Namespace DevComponents.DotNetBar
     <TypeConverter(GetType(ExpandableObjectConverter))>
     Public Class ItemStyle
         Public Property Alignment As StringAlignment
-        Public Property LineAlignment As StringAlignment
         Public Property BackColor1 As New ColorEx
         Public Property BackColor2 As New ColorEx
         Public Property ForeColor As New ColorEx

@@ -61,7 +61,6 @@ Namespace DevComponents.DotNetBar.SuperGrid
         End Property
 
         Public Property Tag As Object
-        Public Property DataItem As Object
         Public Property IsSelected As Boolean
         Public Property Visible As Boolean = True
     End Class

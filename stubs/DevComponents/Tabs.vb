@@ -40,6 +40,13 @@ Namespace DevComponents.DotNetBar
     <ToolboxItem(False)>
     Public MustInherit Class TabHost(Of T As BaseItem)
         Inherits Panel
+        Implements ISupportInitialize
+
+        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+        End Sub
+
+        Public Sub EndInit() Implements ISupportInitialize.EndInit
+        End Sub
 
         Private ReadOnly _strip As New FlowLayoutPanel With {.Dock = DockStyle.Top, .AutoSize = True, .WrapContents = True}
         Private ReadOnly _tabs As New TabsCollection(Of T)
@@ -159,7 +166,6 @@ Namespace DevComponents.DotNetBar
         End Sub
 
         Public Property AttachedControl As Control
-        Public Property PredefinedColor As Integer
         Public Property BackColor As Color
         Public Property TextColor As Color
 
@@ -174,13 +180,7 @@ Namespace DevComponents.DotNetBar
     Public Class TabStripTabChangedEventArgs
         Inherits EventArgs
         Public Sub New(oldTab As TabItem, newTab As TabItem, source As eEventSource)
-            Me.OldTab = oldTab
-            Me.NewTab = newTab
-            Me.EventSource = source
         End Sub
-        Public ReadOnly Property OldTab As TabItem
-        Public ReadOnly Property NewTab As TabItem
-        Public ReadOnly Property EventSource As eEventSource
     End Class
 
     Public Delegate Sub TabStripTabChangedEventHandler(sender As Object, e As TabStripTabChangedEventArgs)
@@ -196,10 +196,7 @@ Namespace DevComponents.DotNetBar
         Public Property TabLayoutType As eTabLayoutType
         Public Property Style As eTabStripStyle
         Public Property ThemeAware As Boolean
-        Public Property TabItemsAlignment As eTabStripAlignment
         Public Property ColorScheme As Object
-        Public Property AutoCloseTabs As Boolean
-        Public Property CloseButtonVisible As Boolean
 
         Protected Overrides Function PanelOf(tab As TabItem) As Control
             Return tab.AttachedControl
@@ -226,7 +223,6 @@ Namespace DevComponents.DotNetBar
     Public Class SuperTabItem
         Inherits TabItem
 
-        Public Property GlobalItem As Boolean
     End Class
 
     ''' <summary>The panel of a SuperTabItem.</summary>
@@ -248,13 +244,7 @@ Namespace DevComponents.DotNetBar
     Public Class SuperTabStripSelectedTabChangedEventArgs
         Inherits EventArgs
         Public Sub New(oldValue As BaseItem, newValue As BaseItem, source As eEventSource)
-            Me.OldValue = oldValue
-            Me.NewValue = newValue
-            Me.EventSource = source
         End Sub
-        Public ReadOnly Property OldValue As BaseItem
-        Public ReadOnly Property NewValue As BaseItem
-        Public ReadOnly Property EventSource As eEventSource
     End Class
 
     ''' <summary>A tab control of SuperTabItems.</summary>
@@ -377,7 +367,6 @@ Namespace DevComponents.DotNetBar
         Private _expanded As Boolean = True
 
         Public Event PanelChanging As PanelChangingEventHandler
-        Public Event ExpandedChanged As EventHandler
 
         Public Sub New()
             AddHandler _buttons.Items.Changed, Sub(s, e) RecalcLayout()
@@ -398,11 +387,16 @@ Namespace DevComponents.DotNetBar
             End Get
         End Property
 
-        ''' <summary>Shows every button again.</summary>
+        ''' <summary>Shows the first hidden button again.</summary>
         Public Sub ShowMoreButtons()
-            For Each b In Items
-                b.Visible = True
-            Next
+            Dim b = Items.FirstOrDefault(Function(i) Not i.Visible)
+            If b IsNot Nothing Then b.Visible = True
+        End Sub
+
+        ''' <summary>Hides the last shown button.</summary>
+        Public Sub ShowFewerButtons()
+            Dim b = Items.LastOrDefault(Function(i) i.Visible)
+            If b IsNot Nothing Then b.Visible = False
         End Sub
 
         Public ReadOnly Property TitlePanel As PanelEx
@@ -424,20 +418,7 @@ Namespace DevComponents.DotNetBar
             Set(value As Boolean)
                 If _expanded = value Then Return
                 _expanded = value
-                RaiseEvent ExpandedChanged(Me, EventArgs.Empty)
             End Set
-        End Property
-
-        Public ReadOnly Property CheckedButton As ButtonItem
-            Get
-                Return _checked
-            End Get
-        End Property
-
-        Public ReadOnly Property SelectedPanel As NavigationPanePanel
-            Get
-                Return PanelOf(_checked)
-            End Get
         End Property
 
         Private Function PanelOf(b As BaseItem) As NavigationPanePanel

@@ -211,8 +211,6 @@ Namespace WebServiceClient
         End Class
         Private Class SetPermissionsOnDocumentInFixedStoreRequest
             Public Property path As String
-            Public Property accountsToGrant As String
-            Public Property gartaniaDS As String
         End Class
 
     End Class

@@ -48,14 +48,12 @@ Partial Public Class Values
     ''' default would leave the default out of range.
     ''' </summary>
     Public Const MIN_UPDOWN_VALUE_FOR_SECURITY_PWD_LENGTH As Integer = 8
-    Public Const MAX_UPDOWN_VALUE_FOR_SECURITY_PWD_LENGTH As Integer = 128
     ''' <summary>
     ''' The log retention range is 30 days to 1825 days (5 * 365). The default of 91 days falls
     ''' inside it.
     ''' </summary>
     Public Const MIN_UPDOWN_VALUE_FOR_COUNTDAYS_OF_SAVE_LOG_MODULE As Integer = 30
     Public Const MAX_UPDOWN_VALUE_FOR_COUNTDAYS_OF_SAVE_LOG_MODULE As Integer = 1825
-    Public Const DEFAULT_COUNTDAYS_OF_SAVE_LOG_MODULE As Integer = 91
     Public Const DEFAULT_UPDOWN_VALUE_FOR_AUTOMATIC_DISCARDING_NUMBER_OF_DAYS As Integer = 180
     Public Const CORRUPTED_LICENSE_STRING As String = "License is corrupted"
     Public Const MIN_UPDOWN_VALUE_FOR_AB_AMOUNT_SHOWN As Integer = 50
@@ -71,18 +69,15 @@ Partial Public Class Values
     Public Const MIN_UPDOWN_VALUE_FOR_AUTOMATIC_DISCARDING_NUMBER_OF_DAYS As Integer = 0
     Public Const MAX_UPDOWN_VALUE_FOR_AUTOMATIC_DISCARDING_NUMBER_OF_DAYS As Integer = 999999
     Public Const MIN_INDENT_IN_TREEVIEW As Integer = 0
-    Public Const MAX_INDENT_IN_TREEVIEW As Integer = 40
     Public Const DEFAULT_INDENT_IN_TREEVIEW As Integer = 7
     ''' <summary>
     ''' SettingDropDownItemNew values are expected to lie from 10000 to 11000. Keep this pair in
     ''' step with that enum.
     ''' </summary>
     Public Const SETTING_DROPDOWN_ITEM_NEW_MAX_VALUE As Integer = 11000
-    Public Const SETTING_DROPDOWN_ITEM_NEW_MIN_VALUE As Integer = 10000
     Public Const DNWE_LOGIN_MAX_ATTEMPTS_MIN As Integer = 1
     Public Const DNWE_LOGIN_MAX_ATTEMPTS_MAX As Integer = 1000
     Public Const DNWE_LOGIN_MAX_ATTEMPTS_BYACCOUNT_DEFAULT As Integer = 5
-    Public Const DNWE_LOGIN_MAX_ATTEMPTS_BYIPADDRESS_DEFAULT As Integer = 20
     Public Const DNWE_Document_GARRETRA_Link_Lifetime_DEFAULT As Integer = 10
     Public Const DNWE_Document_GARRETRA_Link_Lifetime_MIN As Integer = 1
     Public Const DNWE_Document_GARRETRA_Link_Lifetime_MAX As Integer = 30
@@ -120,7 +115,6 @@ Partial Public Class Values
     ''' be compared with the 10 GiB limit below, which does not fit in an Integer.
     ''' </summary>
     Public Const DEFAULT_DNWE_DownloadAsZip_MaxTotalDocumentsSizeInBytes As Double = 2147483647.0
-    Public Const DEFAULT_DNWE_DownloadAsZip_MaxPathLength As Integer = 160
     Public Const DNWE_DownloadAsZip_MaximumExtensionSize_DEFAULT As Integer = 10
     Public Const DNWE_DownloadAsZip_MaximumExtensionSize_MIN As Integer = 2
     Public Const DNWE_DownloadAsZip_MaximumExtensionSize_MAX As Integer = 30
@@ -227,29 +221,6 @@ Partial Public Class Values
     Private Shared _GetSettingPasswordPolicyComplexity_DomainNameConflicts As SettingDropDownItemNew? = Nothing
     Private Shared _GetSettingPasswordPolicyHistoryOrder_CheckHistoryTimes As SettingDropDownItemNew? = Nothing
     Private Shared _GetSettingPasswordPolicyHistoryOrder_MinimumAge As SettingDropDownItemNew? = Nothing
-    Private Shared _GetSettingPasswordPolicyHistoryOrder_MaximumAge As SettingDropDownItemNew? = Nothing
-    Private Shared _GetSettingDocument_DefaultPreviewMode As SettingDropDownItemNew? = Nothing
-    Private Shared _GetSettingExtarct_Attahcments_When_DragDrop_From_Outlook As SettingDropDownItemNew? = Nothing
-    Private Shared _OfficeIntegration_OutlookArchiveSelectLastUsedFolder As SettingDropDownItemNew? = Nothing
-    Private Shared _GetSettingTimeout_HeavySqlCommand As Integer? = Nothing
-    Private Shared _GetSettingAlertSystem_ShowDesktopAlertsSleep As Integer? = Nothing
-    Private Shared _GetSettingAlertSystem_RelaodAlertsInfoSleep As Integer? = Nothing
-    Private Shared _GetInstallationId As Integer? = Nothing
-    Private Shared _SystemMonitoring_LastDateTimeCheck As DateTime? = Nothing
-    Private Shared _SystemMonitoring_LastDateTimeCheckOfFreeDiskSpaceOnDocumentStore As DateTime? = Nothing
-    Private Shared _GetColumnViewForMailListValue As Value = Nothing
-    Private Shared _GetSetting_Notification_Smtp_Auth_Method As SettingDropDownItemNew? = Nothing
-    Private Shared _GetSetting_Notification_Smtp_SecurityMode As SettingDropDownItemNew? = Nothing
-    Private Shared _GetAllow_Old_Workflows As SettingDropDownItemNew? = Nothing
-    Private Shared _GetSettingTConversation_PagingCountOfItemsByOneLoading As Integer? = Nothing
-    Private Shared _GetAdobe_API_ClientId As String = Nothing
-    Private Shared _GetAdobe_API_ClientSecret As String = Nothing
-    Private Shared _GetAdobe_API_DefaultCompression As SettingDropDownItemNew? = Nothing
-    Private Shared _GetSetting_DirEditing_StandartUserUsed_OfficeDocs As SettingDropDownItemNew? = Nothing
-    Private Shared _GetSetting_DirEditing_StandartUserUsed_OtherDocs As SettingDropDownItemNew? = Nothing
-    Private Shared _GetSetting_DirEditing_LoggedUserUsed_OfficeDocs As SettingDropDownItemNew? = Nothing
-    Private Shared _GetSetting_DirEditing_LoggedUserUsed_OtherDocs As SettingDropDownItemNew? = Nothing
-    Private Shared _GetOutlookExtensionMainMessage As SettingDropDownItemNew? = Nothing
 
     ''' <summary>
     ''' Private, so instances can only be created from inside this class. Instanse is the one shared

@@ -23,6 +23,9 @@ Namespace Fundamentals.Model.SearchFilter
 		Next30Days
 		Last365Days
 		Next365Days
+		' Further members that callers use, numbered after the last value in order of first use.
+		None = Unknown
+		_Default = Unknown
 	End Enum
 
 End Namespace

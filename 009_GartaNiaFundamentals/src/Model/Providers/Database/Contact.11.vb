@@ -22,21 +22,6 @@ Namespace Model.Providers.Database
     Partial Private Class Contact_LoadPrimaryCompanyByPersonId
       Inherits Provider.StoredProcedureWrapperBase
 
-      ''' <summary>
-      ''' Column ordinals for the row that Contact_LoadPrimaryCompanyByPersonId returns. Each
-      ''' accessor below passes its field to GartaNiaDB.
-      ''' </summary>
-      Private _CleanName As Integer
-      Private _FirstLetter As Integer
-      Private _Disabled As Integer
-      Private _CustomData As Integer
-      Private _AddressId As Integer
-      Private _Street As Integer
-      Private _ZipCode As Integer
-      Private _City As Integer
-      Private _Region As Integer
-      Private _Country As Integer
-      Private _AddressTypeId As Integer
 
 #Region "Accessors"
 

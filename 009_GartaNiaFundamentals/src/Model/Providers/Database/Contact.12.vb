@@ -15,13 +15,6 @@ Namespace Model.Providers.Database
       Inherits Provider.StoredProcedureWrapperBase
 
       'Calculated fields
-      Private _CustomData As Int32
-      ''' <summary>
-      ''' As Int32 fields these start at 0. The properties below only read the intended columns once
-      ''' each field holds that column's index in the search result.
-      ''' </summary>
-      Private _Punit As Int32
-      Private _HasChildren As Int32
 
       ''' <summary>
       ''' The GartaNiaDB helper chosen for each property decides the type: String for CustomData,

@@ -1026,25 +1026,6 @@ Namespace Model.Providers.Database
             Private _LastEditedBy As Integer
             Private _LastEditedBy_Name As Integer
             Private _Account As Integer
-            Private _SynchronizeIdentifier As Integer
-            Private _Position As Integer
-            Private _FirstLetter As Integer
-            Private _Disabled As Integer
-            Private _CVR As Integer
-            Private _CPR As Integer
-            Private _ContactPersonsCount As Integer
-            Private _IsShortcut As Integer
-            Private _ShortcutParentContactId As Integer
-            Private _ShortcutParentTableId As Integer
-            Private _AddressId As Integer
-            Private _Street As Integer
-            Private _ZipCode As Integer
-            Private _City As Integer
-            Private _Region As Integer
-            Private _Country As Integer
-            Private _AddressTypeId As Integer
-            Private _Email As Integer
-            Private _Mobile As Integer
 
             ''' <summary>
             ''' The reader is passed to the base constructor and is not stored in this class.

@@ -161,32 +161,6 @@ Namespace Model.Providers.Database
         _Disabled = GartaNiaDB.SQLDataReader.GetOrdinal("Disabled")
         _CVR = GartaNiaDB.SQLDataReader.GetOrdinal("CVR")
       End Sub
-      ''' <summary>
-      ''' These fields hold column positions, not row values. An Integer field left unset stays 0,
-      ''' which points at the first column of the result set. A property read before GetOrdinal has
-      ''' run would therefore read column 0 instead of failing.
-      ''' </summary>
-      Private _ContactId As Integer
-      Private _TableId As Integer
-      Private _DisplayName As Integer
-      Private _FirstName As Integer
-      Private _LastName As Integer
-      Private _UrlAddress As Integer
-      Private _ContactTypeId As Integer
-      Private _Created As Integer
-      Private _CreatedBy As Integer
-      Private _CreatedBy_Name As Integer
-      Private _LastEdited As Integer
-      Private _LastEditedBy As Integer
-      Private _LastEditedBy_Name As Integer
-      Private _CustomData As Integer
-      Private _Account As Integer
-      Private _SynchronizeSource As Integer
-      Private _SynchronizeIdentifier As Integer
-      Private _Position As Integer
-      Private _FirstLetter As Integer
-      Private _Disabled As Integer
-      Private _CVR As Integer
     End Class
     ''' <summary>
     ''' Reads the same 21 columns as the vendor wrapper under the same property names. Unlike the
@@ -898,63 +872,6 @@ Namespace Model.Providers.Database
       End Sub
 
 #Region "Private Fields"
-      ''' <summary>
-      ''' Each field stores the position of the like-named column in the archive location result
-      ''' set, not its value. All of them default to 0 until assigned.
-      ''' </summary>
-      Private _FileID As Integer
-      Private _RefNodeId As Integer
-      Private _NodeType As Integer
-      Private _OUId As Integer
-      Private _RefFileId As Integer
-      Private _Year As Integer
-      Private _Sequence As Integer
-      Private _Title As Integer
-      Private _Type As Integer
-      Private _Sort As Integer
-      Private _GUID As Integer
-      Private _Created As Integer
-      Private _CreatedBy As Integer
-      Private _CreatedBy_Name As Integer
-      Private _LastEdited As Integer
-      Private _LastEditedBy As Integer
-      Private _LastEditedBy_Name As Integer
-      Private _IsLockedBy As Integer
-      Private _CustomData As Integer
-      Private _SearchData As Integer
-      Private _Description As Integer
-      Private _Number As Integer
-      Private _Responsible As Integer
-      Private _Status As Integer
-      Private _StatusChanged As Integer
-      Private _StatusChangedBy As Integer
-      Private _StatusChangedBy_Name As Integer
-      Private _ColumnView As Integer
-      Private _DocumentCount As Integer
-      Private _IsOffline As Integer
-      Private _SynchronizeSource As Integer
-      Private _SynchronizeIdentifier As Integer
-      Private _FullOffline As Integer
-      Private _HasShortcut As Integer
-      Private _ArchivingAction As Integer
-      Private _HasWebPage As Integer
-      Private _AutomaticDiscardingCodeId As Integer
-      Private _AutomaticDiscardingState As Integer
-      Private _TreeNodeFont As Integer
-      Private _PermissionRootRecordId As Integer
-      Private _PermissionRootTableId As Integer
-      Private _PermissionsDisconnected As Integer
-      Private _JournalDate As Integer
-      Private _FinishDate As Integer
-      Private _IdentityType As Integer
-      Private _IdentityValue As Integer
-      Private _IdentityContactId As Integer
-      Private _Localization As Integer
-      Private _PublicAccess As Integer
-      Private _PACReferenceId As Integer
-      Private _HasAgendaFolder As Integer
-      Private _CurrencyId As Integer
-      Private _Locked As Integer
 #End Region
 
     End Class

@@ -7,7 +7,7 @@ Namespace Model.Providers.Database
 	''' by column name through the private wrapper classes at the end of this class.
 	''' </summary>
 	Public Class Group
-		Inherits Users.Group
+		Inherits Providers.Users.Group
 
 		Public Sub New(provider As Provider)
 			MyBase.New(provider)

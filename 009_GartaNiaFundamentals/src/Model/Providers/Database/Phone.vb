@@ -7,7 +7,7 @@ Namespace Model.Providers.Database
     ''' returning, even when the procedure fails.
     ''' </summary>
     Public Class Phone
-        Inherits Users.Phone
+        Inherits Providers.Users.Phone
 
         Public Sub New(provider As Provider)
             MyBase.New(provider)

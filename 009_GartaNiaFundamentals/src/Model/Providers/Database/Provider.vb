@@ -858,7 +858,7 @@ Namespace Model.Providers.Database
 #End Region
 #Region "DocumentKey"
         Private _DocumentKey As DocumentKey
-        Public Overrides ReadOnly Property DocumentKey() As DocumentKey
+        Public Overrides ReadOnly Property DocumentKey() As Providers.DocumentKey
             Get
                 If _DocumentKey Is Nothing Then
                     _DocumentKey = New DocumentKey(Me)
@@ -3170,7 +3170,7 @@ Namespace Model.Providers.Database
 #End Region
 #Region "CheckInParameters"
         Private _CheckInParameters As CheckInParameters
-        Public Overrides ReadOnly Property CheckInParameters As CheckInParameters
+        Public Overrides ReadOnly Property CheckInParameters As Providers.CheckInParameters
             Get
                 If _CheckInParameters Is Nothing Then
                     _CheckInParameters = New CheckInParameters(Me)
@@ -3853,7 +3853,7 @@ Namespace Model.Providers.Database
         End Property
 #End Region
 #Region "BI General"
-        Public Overrides ReadOnly Property General As General
+        Public Overrides ReadOnly Property General As Providers.General
             Get
                 Throw New NotImplementedException
             End Get

@@ -10,7 +10,7 @@ Imports GartaNia.Fundamentals.Model.DTO
 
 Namespace Model.Providers.Database
     Partial Public Class User
-        Inherits Users.User
+        Inherits Providers.Users.User
 
 #Region "Private Classes"
 

@@ -16,7 +16,7 @@ Namespace Model.Providers.Database
 #End Region
 
 	Partial Public Class User
-		Inherits Users.User
+		Inherits Providers.Users.User
 
     Partial Private Class LoadUserByCpr
         Inherits Provider.StoredProcedureWrapperBase

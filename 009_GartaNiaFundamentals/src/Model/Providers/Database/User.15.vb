@@ -15,7 +15,7 @@ Imports GartaNia.Fundamentals.Placement
 Namespace Model.Providers.Database
 
     Partial Public Class User
-        Inherits Users.User
+        Inherits Providers.Users.User
 
 
 #Region "Inherited methods"

@@ -11,7 +11,7 @@ Imports GartaNia.Commons.File
 
 Namespace Model.Providers.Database
 Partial Public Class User
-    Inherits Users.User
+    Inherits Providers.Users.User
 
 
 

@@ -15,53 +15,6 @@ Namespace Model.Providers.Database
       Inherits Provider.StoredProcedureWrapperBase
 
 
-      ''' <summary>
-      ''' Each field holds a column's position in the result set, not the column's value, so the
-      ''' fields for text, date and flag columns are Integer too. The getters keep no copy of a row:
-      ''' every call passes the stored position to GartaNiaDB.
-      ''' </summary>
-      Private _CreatedBy As Integer
-      Private _CreatedBy_Name As Integer
-      Private _LastEdited As Integer
-      Private _LastEditedBy As Integer
-      Private _LastEditedBy_Name As Integer
-      Private _IsLockedBy As Integer
-      Private _CustomData As Integer
-      Private _SearchData As Integer
-      Private _Description As Integer
-      Private _Number As Integer
-      Private _EncryptContractId As Integer
-      Private _Responsible As Integer
-      Private _Status As Integer
-      Private _StatusChanged As Integer
-      Private _StatusChangedBy As Integer
-      Private _StatusChangedBy_Name As Integer
-      Private _ColumnView As Integer
-      Private _DocumentCount As Integer
-      Private _IsOffline As Integer
-      Private _SynchronizeSource As Integer
-      Private _SynchronizeIdentifier As Integer
-      Private _FullOffline As Integer
-      Private _HasShortcut As Integer
-      Private _ArchivingAction As Integer
-      Private _HasWebPage As Integer
-      Private _AutomaticDiscardingCodeId As Integer
-      Private _AutomaticDiscardingState As Integer
-      Private _TreeNodeFont As Integer
-      Private _PermissionRootRecordId As Integer
-      Private _PermissionRootTableId As Integer
-      Private _PermissionsDisconnected As Integer
-      Private _JournalDate As Integer
-      Private _FinishDate As Integer
-      Private _IdentityType As Integer
-      Private _IdentityValue As Integer
-      Private _IdentityContactId As Integer
-      Private _Localization As Integer
-      Private _PublicAccess As Integer
-      Private _PACReferenceId As Integer
-      Private _HasAgendaFolder As Integer
-      Private _CurrencyId As Integer
-      Private _Locked As Integer
 
       Public ReadOnly Property CreatedBy() As Integer
         Get

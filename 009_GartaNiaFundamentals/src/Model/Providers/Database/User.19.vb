@@ -7,39 +7,6 @@ Partial Public Class User
     Partial Private Class UserLoadSoonToExpire
         Inherits Provider.StoredProcedureWrapperBase
 
-        ''' <summary>
-        ''' VB starts Integer fields at 0. Until GetOrdinal has run, every property here would read
-        ''' the first column of the row.
-        ''' </summary>
-        Private _UserId As Integer
-        Private _Account As Integer
-        Private _FirstName As Integer
-        Private _LastName As Integer
-        Private _UserName As Integer
-        Private _PasswordLastChanged As Integer
-        ''' <summary>
-        ''' The expiry details come from four separate columns, and they are read as different
-        ''' types. This one is a date; the next three are whole numbers.
-        ''' </summary>
-        Private _PasswordExpireDateBytblUser As Integer
-        Private _PasswordExpireIntBytblUser As Integer
-        Private _CountOfDaysBeforeExpire As Integer
-        ''' <summary>
-        ''' Despite "Date" in the name, this column is read with GetInteger. It must hold a whole
-        ''' number in the result set, not a date.
-        ''' </summary>
-        Private _PasswordExpireDateAndDelayToExpireBytblAlert As Integer
-        Private _Title As Integer
-        Private _Language As Integer
-        Private _Disabled As Integer
-        Private _UserType As Integer
-        Private _HasPassword As Integer
-        Private _AccessClient As Integer
-        Private _AccessPortal As Integer
-        Private _AccessMobile As Integer
-        Private _AccessRelation As Integer
-        Private _Blocked As Integer
-        Private _IsDefinedBySetting As Integer
 
         ''' <summary>
         ''' All getters follow one pattern: pass the stored column position to the GartaNiaDB reader

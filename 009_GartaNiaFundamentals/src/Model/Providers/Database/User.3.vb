@@ -11,7 +11,7 @@ Imports GartaNia.Fundamentals.Model.Users
 
 Namespace Model.Providers.Database
 Partial Public Class User
-    Inherits Users.User
+    Inherits Providers.Users.User
 
 #Region "SELECT BY Group ID "
 

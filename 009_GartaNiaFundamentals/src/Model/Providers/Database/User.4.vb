@@ -708,16 +708,5 @@ Partial Public Class User
     ObjectData.Salt = dr.Salt
   End Sub
 
-  Private Function LoadPassword_DR(userAccount As String, domain As String, Optional checkEmailIfFailed As Boolean = False, Optional allowTemporaryPassword As Boolean = False) As Microsoft.Data.SqlClient.SqlDataReader
-    Dim Conn As New Microsoft.Data.SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
-    Dim cmd As New Microsoft.Data.SqlClient.SqlCommand("User_LoadPassword", Conn)
-    cmd.Parameters.Add("@account", SqlDbType.NVarChar, 255).Value = userAccount
-    ' No password is sent here. The procedure is expected to return the stored hash and salt for
-    ' the matched account.
-    cmd.Parameters.Add("@domain", SqlDbType.NVarChar, 255).Value = domain
-    cmd.CommandType = CommandType.StoredProcedure
-    Conn.Open()
-    Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
-  End Function
 End Class
 End Namespace

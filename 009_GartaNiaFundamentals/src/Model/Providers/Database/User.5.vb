@@ -9,7 +9,7 @@ Imports GartaNia.Fundamentals.Functions.DB
 Namespace Model.Providers.Database
 
 Partial Public Class User
-    Inherits Users.User
+    Inherits Providers.Users.User
 
     ''' <summary>
     ''' Returns an open reader. The connection stays open until the caller closes the reader, and

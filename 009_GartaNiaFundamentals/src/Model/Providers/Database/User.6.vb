@@ -5,7 +5,7 @@ Imports System.Data
 Imports System.Net.Mail
 Namespace Model.Providers.Database
 Partial Public Class User
-    Inherits Users.User
+    Inherits Providers.Users.User
 
 
 #Region "UserLoadMarkedAsWeb"

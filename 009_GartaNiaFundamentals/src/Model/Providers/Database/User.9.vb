@@ -6,7 +6,7 @@ Imports GartaNia.Fundamentals.Model.Enums.GuidEnums
 
 Namespace Model.Providers.Database
     Partial Public Class User
-        Inherits Users.User
+        Inherits Providers.Users.User
 
 
 #Region "User Select by Id"

@@ -271,7 +271,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 	Private _AddressType As AddressType
-	Public Overrides ReadOnly Property AddressType As AddressType
+	Public Overrides ReadOnly Property AddressType As Providers.AddressBook.AddressType
 		Get
 			If _AddressType Is Nothing Then
 				_AddressType = New AddressType(Me)
@@ -280,7 +280,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 	Private _EmailAddressType As EmailAddressType
-	Public Overrides ReadOnly Property EmailAddressType As EmailAddressType
+	Public Overrides ReadOnly Property EmailAddressType As Providers.AddressBook.EmailAddressType
 		Get
 			If _EmailAddressType Is Nothing Then
 				_EmailAddressType = New EmailAddressType(Me)
@@ -289,7 +289,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 	Private _PhoneType As PhoneType
-	Public Overrides ReadOnly Property PhoneType As PhoneType
+	Public Overrides ReadOnly Property PhoneType As Providers.AddressBook.PhoneType
 		Get
 			If _PhoneType Is Nothing Then
 				_PhoneType = New PhoneType(Me)
@@ -316,7 +316,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 	Private _ContactType As ContactType
-	Public Overrides ReadOnly Property ContactType As ContactType
+	Public Overrides ReadOnly Property ContactType As Providers.AddressBook.ContactType
 		Get
 			If _ContactType Is Nothing Then
 				_ContactType = New ContactType(Me)
@@ -433,7 +433,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 	Private _ZipCode As ZipCode
-	Public Overrides ReadOnly Property ZipCode As ZipCode
+	Public Overrides ReadOnly Property ZipCode As Providers.AddressBook.ZipCode
 		Get
 			If _ZipCode Is Nothing Then
 				_ZipCode = New ZipCode(Me)
@@ -451,7 +451,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 	Private _AgendaFunction As AgendaFunction
-	Public Overrides ReadOnly Property AgendaFunction As AgendaFunction
+	Public Overrides ReadOnly Property AgendaFunction As Providers.Agenda.AgendaFunction
 		Get
 			If _AgendaFunction Is Nothing Then
 				_AgendaFunction = New AgendaFunction(Me)
@@ -460,7 +460,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 	Private _SigningMessage As SigningMessage
-	Public Overrides ReadOnly Property SigningMessage As SigningMessage
+	Public Overrides ReadOnly Property SigningMessage As Providers.Signing.SigningMessage
 		Get
 			If _SigningMessage Is Nothing Then
 				_SigningMessage = New SigningMessage(Me)
@@ -523,13 +523,13 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property CustomLabelItemChangeLog As CustomLabelItemChangeLog
+	Public Overrides ReadOnly Property CustomLabelItemChangeLog As Providers.Localization.CustomLabelItemChangeLog
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property DestinationLog As Model.Providers.Email.DestinationLog
+	Public Overrides ReadOnly Property DestinationLog As Providers.Email.DestinationLog
 		Get
 			Throw New NotImplementedException
 		End Get
@@ -632,25 +632,25 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property Item As Item
+	Public Overrides ReadOnly Property Item As Providers.Taxonomy.Item
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property TaxonomyType As TaxonomyType
+	Public Overrides ReadOnly Property TaxonomyType As Providers.Taxonomy.TaxonomyType
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property Label As Label
+	Public Overrides ReadOnly Property Label As Providers.Localization.Label
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property LabelItem As LabelItem
+	Public Overrides ReadOnly Property LabelItem As Providers.Localization.LabelItem
 		Get
 			Throw new NotImplementedException
 		End Get
@@ -794,7 +794,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property PropertyProfile As PropertyProfile
+	Public Overrides ReadOnly Property PropertyProfile As Providers.MicrosoftOfficeProperty.PropertyProfile
 		Get
 			Throw new NotImplementedException
 		End Get
@@ -818,7 +818,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property SearchFilterItem As SearchFilterItem
+	Public Overrides ReadOnly Property SearchFilterItem As Providers.SearchFilter.SearchFilterItem
 		Get
 			Throw New NotImplementedException
 		End Get
@@ -945,7 +945,7 @@ Public NotInheritable Class Provider
 	''' Created on first read and reused, unlike most members in this region.
 	''' </summary>
 	Private _ContactPosition As ContactPosition
-	Public Overrides ReadOnly Property ContactPosition As ContactPosition
+	Public Overrides ReadOnly Property ContactPosition As Providers.AddressBook.ContactPosition
 		Get
 			If _ContactPosition Is Nothing Then
 				_ContactPosition = new ContactPosition(Me)
@@ -1093,7 +1093,7 @@ Public NotInheritable Class Provider
 	End Property
 
 
-	Public Overrides ReadOnly Property UserDefinedMenu As Model.Providers.Menu.UserDefinedMenu
+	Public Overrides ReadOnly Property UserDefinedMenu As Providers.Menu.UserDefinedMenu
 		Get
 			Throw New NotImplementedException("OUFolder")
 		End Get
@@ -1110,7 +1110,7 @@ Public NotInheritable Class Provider
 	''' read.
 	''' </summary>
 	Private _MailListType As MailListType
-	Public Overrides ReadOnly Property MailListType As MailListType
+	Public Overrides ReadOnly Property MailListType As Providers.MailList.MailListType
 		Get
 			If _MailListType Is Nothing Then
 				_MailListType = New MailListType(Me)
@@ -1119,19 +1119,19 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property DocumentMailList As DocumentMailList
+	Public Overrides ReadOnly Property DocumentMailList As Providers.MailList.DocumentMailList
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property DocumentMailListPart As DocumentMailListPart
+	Public Overrides ReadOnly Property DocumentMailListPart As Providers.MailList.DocumentMailListPart
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property IconFolder As Model.Providers.Icon.IconFolder
+	Public Overrides ReadOnly Property IconFolder As Providers.Icon.IconFolder
 		Get
 			Throw New NotImplementedException("IconFolder")
 		End Get
@@ -1455,7 +1455,7 @@ Public NotInheritable Class Provider
 	''' The backing field is typed Setting, but the override must keep the base signature's type
 	''' Value, so callers see the instance through Value.
 	''' </summary>
-	Public Overrides ReadOnly Property Setting As Value
+	Public Overrides ReadOnly Property Setting As Providers.Setting.Value
 		Get
 			If _Setting Is Nothing Then
 				_Setting = New Setting(Me)
@@ -1467,7 +1467,7 @@ Public NotInheritable Class Provider
 	''' <summary>
 	''' Only Setting is usable offline; reading the setting log always throws.
 	''' </summary>
-	Public Overrides ReadOnly Property SettingLog As SettingLog
+	Public Overrides ReadOnly Property SettingLog As Providers.Setting.SettingLog
 		Get
 			Throw New NotImplementedException
 		End Get
@@ -1477,7 +1477,7 @@ Public NotInheritable Class Provider
 	''' Created on first read and reused.
 	''' </summary>
 	Private _ModificationLog As Model.Providers.Log.ModificationLog
-	Public Overrides ReadOnly Property ModificationLog As Model.Providers.Log.ModificationLog
+	Public Overrides ReadOnly Property ModificationLog As Providers.Log.ModificationLog
 		Get
 			If _ModificationLog Is Nothing Then
 				_ModificationLog = New Log.ModificationLog(Me)
@@ -1489,7 +1489,7 @@ Public NotInheritable Class Provider
 	''' <summary>
 	''' The offline modification log part is not created by this provider; reading it always throws.
 	''' </summary>
-	Public Overrides ReadOnly Property OfflineModificationLog As OfflineModificationLog
+	Public Overrides ReadOnly Property OfflineModificationLog As Providers.Log.OfflineModificationLog
 		Get
 			Throw New NotImplementedException
 		End Get
@@ -1505,7 +1505,7 @@ Public NotInheritable Class Provider
 	''' Created on first read and reused.
 	''' </summary>
 	Private _Icon As Icon.Icon
-	Public Overrides ReadOnly Property Icon As Model.Providers.Icon.Icon
+	Public Overrides ReadOnly Property Icon As Providers.Icon.Icon
 		Get
 			If _Icon Is Nothing Then
 				_Icon = New Icon.Icon(Me)
@@ -1753,25 +1753,25 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property LogEntry As LogEntry
+	Public Overrides ReadOnly Property LogEntry As Providers.Log.LogEntry
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property LogMerge As LogMerge
+	Public Overrides ReadOnly Property LogMerge As Providers.Log.LogMerge
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property LogException As LogException
+	Public Overrides ReadOnly Property LogException As Providers.Log.LogException
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property PermissionLogEntry As PermissionLogEntry
+	Public Overrides ReadOnly Property PermissionLogEntry As Providers.Log.PermissionLogEntry
 		Get
 			Throw New NotImplementedException
 		End Get
@@ -1783,49 +1783,49 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property ExternalPublishSite As ExternalPublishSite
+	Public Overrides ReadOnly Property ExternalPublishSite As Providers.ExternalPublish.ExternalPublishSite
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property ExternalPublishNode As ExternalPublishNode
+	Public Overrides ReadOnly Property ExternalPublishNode As Providers.ExternalPublish.ExternalPublishNode
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property ExternalPublishedElement As ExternalPublishedElement
+	Public Overrides ReadOnly Property ExternalPublishedElement As Providers.ExternalPublish.ExternalPublishedElement
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property SearchQuery As SearchQuery
+	Public Overrides ReadOnly Property SearchQuery As Providers.ExternalPublish.SearchQuery
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property FileReportObject As Model.Providers.DocumentsAndFiles.FileReportObject
+	Public Overrides ReadOnly Property FileReportObject As Providers.DocumentsAndFiles.FileReportObject
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property FileRolloutHistory As Model.Providers.DocumentsAndFiles.FileRolloutHistory
+	Public Overrides ReadOnly Property FileRolloutHistory As Providers.DocumentsAndFiles.FileRolloutHistory
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property Email As Model.Providers.Email.Email
+	Public Overrides ReadOnly Property Email As Providers.Email.Email
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property EmailMessage As Model.Providers.Email.EmailMessage
+	Public Overrides ReadOnly Property EmailMessage As Providers.Email.EmailMessage
 		Get
 			Throw New NotImplementedException
 		End Get
@@ -1915,37 +1915,37 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property StateArchiveDocument As StateArchiveDocument
+	Public Overrides ReadOnly Property StateArchiveDocument As Providers.Archiving.StateArchiveDocument
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property StateArchiveCompany As Model.Providers.Archiving.Company
+	Public Overrides ReadOnly Property StateArchiveCompany As Providers.Archiving.Company
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property StateArchivePerson As Model.Providers.Archiving.Person
+	Public Overrides ReadOnly Property StateArchivePerson As Providers.Archiving.Person
 		Get
 			Throw new NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property Period As Period
+	Public Overrides ReadOnly Property Period As Providers.Archiving.Period
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property PeriodDocument As PeriodDocument
+	Public Overrides ReadOnly Property PeriodDocument As Providers.Archiving.PeriodDocument
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property ArchiveDocument As ArchiveDocument
+	Public Overrides ReadOnly Property ArchiveDocument As Providers.Archiving.ArchiveDocument
 		Get
 			Throw New NotImplementedException
 		End Get
@@ -1961,7 +1961,7 @@ Public NotInheritable Class Provider
 	''' <summary>
 	''' Created on first read and reused.
 	''' </summary>
-	Public Overrides ReadOnly Property ExplorerView As ExplorerView
+	Public Overrides ReadOnly Property ExplorerView As Providers.Explorers.ExplorerView
 		Get
 			If _ExplorerView Is Nothing Then
 				_ExplorerView = New ExplorerView(Me)
@@ -1970,7 +1970,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property ObjectCustomFieldValue As ObjectCustomFieldValue
+	Public Overrides ReadOnly Property ObjectCustomFieldValue As Providers.Explorers.ObjectCustomFieldValue
 		Get
 			Throw New NotImplementedException
 		End Get
@@ -1980,7 +1980,7 @@ Public NotInheritable Class Provider
 	''' <summary>
 	''' Created on first read and reused.
 	''' </summary>
-	Public Overrides ReadOnly Property ExplorerColumnDescriptor As ExplorerColumnDescriptor
+	Public Overrides ReadOnly Property ExplorerColumnDescriptor As Providers.Explorers.ExplorerColumnDescriptor
 		Get
 			If _ExplorerColumnDescriptor Is Nothing Then
 				_ExplorerColumnDescriptor = new ExplorerColumnDescriptor(Me)
@@ -1993,7 +1993,7 @@ Public NotInheritable Class Provider
 	''' <summary>
 	''' Created on first read and reused. ExplorerViewUserRelation, by contrast, throws.
 	''' </summary>
-	Public Overrides ReadOnly Property ExplorerCellFormattingRule As ExplorerCellFormattingRule
+	Public Overrides ReadOnly Property ExplorerCellFormattingRule As Providers.Explorers.ExplorerCellFormattingRule
 		Get
 			If _ExplorerCellFormattingRule Is Nothing Then
 				_ExplorerCellFormattingRule = new ExplorerCellFormattingRule(Me)
@@ -2002,19 +2002,19 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property ExplorerViewUserRelation As ExplorerViewUserRelation
+	Public Overrides ReadOnly Property ExplorerViewUserRelation As Providers.Explorers.ExplorerViewUserRelation
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property DebugInfo As Model.Providers.DebugInfo
+	Public Overrides ReadOnly Property DebugInfo As Providers.DebugInfo
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property ADOU As ADOU
+	Public Overrides ReadOnly Property ADOU As Providers.AD.ADOU
 		Get
 			Throw New NotImplementedException
 		End Get
@@ -2032,19 +2032,19 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property PerfomanceTestResult As PerfomanceTestResult
+	Public Overrides ReadOnly Property PerfomanceTestResult As Providers.PerfomanceTest.PerfomanceTestResult
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property EnvironmentStatistics As EnvironmentStatistics
+	Public Overrides ReadOnly Property EnvironmentStatistics As Providers.PerfomanceTest.EnvironmentStatistics
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property SQLServerSystemInfo As SQLServerSystemInfo
+	Public Overrides ReadOnly Property SQLServerSystemInfo As Providers.PerfomanceTest.SQLServerSystemInfo
 		Get
 			Throw new NotImplementedException("SQLServerSystemInfo")
 		End Get
@@ -2054,7 +2054,7 @@ Public NotInheritable Class Provider
 	''' <summary>
 	''' Created on first read and reused.
 	''' </summary>
-	Public Overrides ReadOnly Property ImageRule As ImageRule
+	Public Overrides ReadOnly Property ImageRule As Providers.ImageMetadata.ImageRule
 		Get
 			If _ImageRule Is Nothing Then
 				_ImageRule = new ImageRule(Me)
@@ -2063,7 +2063,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property AdMappingItem As AdMappingItem
+	Public Overrides ReadOnly Property AdMappingItem As Providers.AD.AdMappingItem
 		Get
 			Throw New NotImplementedException
 		End Get
@@ -2196,7 +2196,7 @@ Public NotInheritable Class Provider
 			Throw New NotImplementedException
 		End Get
 	End Property
-	Public Overrides ReadOnly Property DatabaseConnection As DatabaseConnection
+	Public Overrides ReadOnly Property DatabaseConnection As Providers.DatabaseConnection.DatabaseConnection
 		Get
 			Throw New NotImplementedException
 		End Get
@@ -2214,31 +2214,31 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property Alert As Model.Providers.Alert.Alert
+	Public Overrides ReadOnly Property Alert As Providers.Alert.Alert
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property Activity As Model.Providers.Activity.Activity
+	Public Overrides ReadOnly Property Activity As Providers.Activity.Activity
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property AgendaFolder As Model.Providers.Agenda.Folder
+	Public Overrides ReadOnly Property AgendaFolder As Providers.Agenda.Folder
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property AgendaCommittee As Model.Providers.Agenda.Committee
+	Public Overrides ReadOnly Property AgendaCommittee As Providers.Agenda.Committee
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property AgendaCommitteeMember As Model.Providers.Agenda.CommitteeMember
+	Public Overrides ReadOnly Property AgendaCommitteeMember As Providers.Agenda.CommitteeMember
 		Get
 			Throw New NotImplementedException
 		End Get
@@ -2250,7 +2250,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property AgendaMeeting As Model.Providers.Agenda.AgendaMeeting
+	Public Overrides ReadOnly Property AgendaMeeting As Providers.Agenda.AgendaMeeting
 		Get
 			Throw New NotImplementedException
 		End Get
@@ -2262,7 +2262,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property AgendaMeetingMember As Model.Providers.Agenda.AgendaMeetingMember
+	Public Overrides ReadOnly Property AgendaMeetingMember As Providers.Agenda.AgendaMeetingMember
 		Get
 			Throw New NotImplementedException
 		End Get
@@ -2287,25 +2287,25 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property AgendaItem As Model.Providers.Agenda.AgendaItem
+	Public Overrides ReadOnly Property AgendaItem As Providers.Agenda.AgendaItem
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property AgendaItemForMerge As Model.Providers.Agenda.AgendaItemForMerge
+	Public Overrides ReadOnly Property AgendaItemForMerge As Providers.Agenda.AgendaItemForMerge
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property AgendaItemHistory As Model.Providers.Agenda.AgendaItemHistory
+	Public Overrides ReadOnly Property AgendaItemHistory As Providers.Agenda.AgendaItemHistory
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property AgendaAttachment As Model.Providers.Agenda.AgendaAttachment
+	Public Overrides ReadOnly Property AgendaAttachment As Providers.Agenda.AgendaAttachment
 		Get
 			Throw New NotImplementedException
 		End Get
@@ -2330,7 +2330,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property AgendaGeneratedDocument As Model.Providers.Agenda.AgendaGeneratedDocument
+	Public Overrides ReadOnly Property AgendaGeneratedDocument As Providers.Agenda.AgendaGeneratedDocument
 		Get
 			Throw New NotImplementedException
 		End Get
@@ -2361,13 +2361,13 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property AgendaAnnotatedDocument As Model.Providers.Agenda.AgendaAnnotatedDocument
+	Public Overrides ReadOnly Property AgendaAnnotatedDocument As Providers.Agenda.AgendaAnnotatedDocument
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property AgendaNote As Model.Providers.Agenda.AgendaNote
+	Public Overrides ReadOnly Property AgendaNote As Providers.Agenda.AgendaNote
 		Get
 			Throw New NotImplementedException
 		End Get
@@ -2392,19 +2392,19 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property RecycleBinQueueEntry As Model.Providers.RecycleBin.QueueEntry
+	Public Overrides ReadOnly Property RecycleBinQueueEntry As Providers.RecycleBin.QueueEntry
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property ZipNode As Model.Providers.GeneralZIP.ZipNode
+	Public Overrides ReadOnly Property ZipNode As Providers.GeneralZIP.ZipNode
 		Get
 			Throw New NotImplementedException
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property Conversation As Chat.Conversation
+	Public Overrides ReadOnly Property Conversation As Providers.Conversation
 		Get
 			Throw New NotImplementedException
 		End Get
@@ -2469,7 +2469,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property ConversationV2 As Model.Providers.ConversationV2.Conversation
+	Public Overrides ReadOnly Property ConversationV2 As Providers.ConversationV2.Conversation
 		Get
 			Throw New NotImplementedException
 		End Get

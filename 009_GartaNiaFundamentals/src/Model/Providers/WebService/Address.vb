@@ -4,7 +4,7 @@ Namespace Model.Providers.WebService
 	''' request and runs one numbered job on the application server.
 	''' </summary>
 	Public Class [Address]
-		Inherits Users.Address
+		Inherits Providers.Users.Address
 
 #Region " Constructors "
 

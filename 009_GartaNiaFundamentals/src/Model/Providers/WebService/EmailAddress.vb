@@ -4,7 +4,7 @@ Namespace Model.Providers.WebService
 	''' job sent to the application server.
 	''' </summary>
 	Public Class EmailAddress
-		Inherits Users.EmailAddress
+		Inherits Providers.Users.EmailAddress
 
 #Region " Constructors "
 

@@ -4,7 +4,7 @@ Namespace Model.Providers.WebService
 	''' relations and departments. Each method runs one numbered job.
 	''' </summary>
 	Public Class Group
-		Inherits Users.Group
+		Inherits Providers.Users.Group
 
 #Region " Constructors "
 

@@ -4,7 +4,7 @@ Namespace Model.Providers.WebService
 	''' one numbered job on the application server.
 	''' </summary>
 	Public Class Phone
-		Inherits Users.Phone
+		Inherits Providers.Users.Phone
 
 #Region " Constructors "
 

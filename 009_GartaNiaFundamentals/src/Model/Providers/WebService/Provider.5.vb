@@ -31,7 +31,7 @@ Namespace Model.Providers.WebService
         ''' property provider. Return the right provider for OrganizationHierachy
         ''' </summary>
 
-        Public Overrides ReadOnly Property OrganizationHierachy() As GartaNia.Fundamentals.Model.Providers.OrganizationHierachy
+        Public Overrides ReadOnly Property OrganizationHierachy() As Providers.OrganizationHierachy
             Get
                 ' Every service property below follows the same rule. It is built on first read
                 ' and stored in its field, and later reads on this Provider return that same
@@ -54,7 +54,7 @@ Namespace Model.Providers.WebService
         ''' Each one is returned as the matching Model.Providers.MetaForms type, and each has its
         ''' own field and is created on its own first read.
         ''' </summary>
-        Public Overrides ReadOnly Property MetaForms_Form As Model.Providers.MetaForms.Form
+        Public Overrides ReadOnly Property MetaForms_Form As Providers.MetaForms.Form
             Get
                 If _MetaForms_Form Is Nothing Then
                     _MetaForms_Form = New GartaNia.Fundamentals.Model.Providers.WebService.MetaForms.Form(Me)
@@ -63,7 +63,7 @@ Namespace Model.Providers.WebService
                 Return _MetaForms_Form
             End Get
         End Property
-        Public Overrides ReadOnly Property MetaForms_FormVersion As Model.Providers.MetaForms.FormVersion
+        Public Overrides ReadOnly Property MetaForms_FormVersion As Providers.MetaForms.FormVersion
             Get
                 If _MetaForms_FormVersion Is Nothing Then
                     _MetaForms_FormVersion = New GartaNia.Fundamentals.Model.Providers.WebService.MetaForms.FormVersion(Me)
@@ -72,7 +72,7 @@ Namespace Model.Providers.WebService
                 Return _MetaForms_FormVersion
             End Get
         End Property
-        Public Overrides ReadOnly Property MetaForms_Value As Model.Providers.MetaForms.Value
+        Public Overrides ReadOnly Property MetaForms_Value As Providers.MetaForms.Value
             Get
                 If _MetaForms_Value Is Nothing Then
                     _MetaForms_Value = New GartaNia.Fundamentals.Model.Providers.WebService.MetaForms.Value(Me)
@@ -82,7 +82,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property MetaForms_PropertySelection As Model.Providers.MetaForms.PropertySelection
+        Public Overrides ReadOnly Property MetaForms_PropertySelection As Providers.MetaForms.PropertySelection
             Get
                 If _MetaForms_PropertySelection Is Nothing Then
                     _MetaForms_PropertySelection = New GartaNia.Fundamentals.Model.Providers.WebService.MetaForms.PropertySelection(Me)
@@ -91,7 +91,7 @@ Namespace Model.Providers.WebService
                 Return _MetaForms_PropertySelection
             End Get
         End Property
-        Public Overrides ReadOnly Property MetaForms_Field As Model.Providers.MetaForms.Field
+        Public Overrides ReadOnly Property MetaForms_Field As Providers.MetaForms.Field
             Get
                 If _MetaForms_Field Is Nothing Then
                     _MetaForms_Field = New GartaNia.Fundamentals.Model.Providers.WebService.MetaForms.Field(Me)
@@ -100,7 +100,7 @@ Namespace Model.Providers.WebService
                 Return _MetaForms_Field
             End Get
         End Property
-        Public Overrides ReadOnly Property MetaForms_FieldEnumValue As Model.Providers.MetaForms.FieldEnumValue
+        Public Overrides ReadOnly Property MetaForms_FieldEnumValue As Providers.MetaForms.FieldEnumValue
             Get
                 If _MetaForms_FieldEnumValue Is Nothing Then
                     _MetaForms_FieldEnumValue = New GartaNia.Fundamentals.Model.Providers.WebService.MetaForms.FieldEnumValue(Me)
@@ -113,7 +113,7 @@ Namespace Model.Providers.WebService
         ''' <summary>
         ''' property provider. Return the right provider for Document
         ''' </summary>
-        Public Overrides ReadOnly Property Document() As GartaNia.Fundamentals.Model.Providers.Document
+        Public Overrides ReadOnly Property Document() As Providers.Document
             Get
                 ' Callers see only the base Model.Providers.Document contract. The object behind
                 ' it is the WebService implementation built on this line.
@@ -128,7 +128,7 @@ Namespace Model.Providers.WebService
         ''' <summary>
         ''' property provider. Return the right provider for DocumentContent
         ''' </summary>
-        Public Overrides ReadOnly Property DocumentContent() As GartaNia.Fundamentals.Model.Providers.DocumentContent
+        Public Overrides ReadOnly Property DocumentContent() As Providers.DocumentContent
             Get
                 If _DocumentContent Is Nothing Then
                     _DocumentContent = New GartaNia.Fundamentals.Model.Providers.WebService.DocumentContent(Me)
@@ -142,7 +142,7 @@ Namespace Model.Providers.WebService
         ''' <summary>
         ''' property provider. Return the right provider for TemplateFolder
         ''' </summary>
-        Public Overrides ReadOnly Property TemplateFolder() As GartaNia.Fundamentals.Model.Providers.TemplateFolder
+        Public Overrides ReadOnly Property TemplateFolder() As Providers.TemplateFolder
             Get
                 If _TemplateFolder Is Nothing Then
                     _TemplateFolder = New GartaNia.Fundamentals.Model.Providers.WebService.TemplateFolder(Me)
@@ -154,7 +154,7 @@ Namespace Model.Providers.WebService
         ''' <summary>
         ''' property provider. Return the right provider for Part
         ''' </summary>
-        Public Overrides ReadOnly Property Part() As GartaNia.Fundamentals.Model.Providers.Part
+        Public Overrides ReadOnly Property Part() As Providers.Part
             Get
                 If _Part Is Nothing Then
                     _Part = New GartaNia.Fundamentals.Model.Providers.WebService.Part(Me)
@@ -166,7 +166,7 @@ Namespace Model.Providers.WebService
         ''' <summary>
         ''' property provider. Return the right provider for DocumentType
         ''' </summary>
-        Public Overrides ReadOnly Property DocumentType() As GartaNia.Fundamentals.Model.Providers.DocumentType
+        Public Overrides ReadOnly Property DocumentType() As Providers.DocumentType
             Get
                 If _DocumentType Is Nothing Then
                     _DocumentType = New GartaNia.Fundamentals.Model.Providers.WebService.DocumentType(Me)
@@ -178,7 +178,7 @@ Namespace Model.Providers.WebService
         ''' <summary>
         ''' property provider. Return the right provider for DocumentFlowType
         ''' </summary>
-        Public Overrides ReadOnly Property DocumentFlowType() As GartaNia.Fundamentals.Model.Providers.DocumentFlowType
+        Public Overrides ReadOnly Property DocumentFlowType() As Providers.DocumentFlowType
             Get
                 If _DocumentFlowType Is Nothing Then
                     _DocumentFlowType = New GartaNia.Fundamentals.Model.Providers.WebService.DocumentFlowType(Me)
@@ -190,7 +190,7 @@ Namespace Model.Providers.WebService
         ''' <summary>
         ''' property provider. Return the right provider for DocumentFlow
         ''' </summary>
-        Public Overrides ReadOnly Property DocumentFlow() As GartaNia.Fundamentals.Model.Providers.DocumentFlow
+        Public Overrides ReadOnly Property DocumentFlow() As Providers.DocumentFlow
             Get
                 If _DocumentFlow Is Nothing Then
                     _DocumentFlow = New GartaNia.Fundamentals.Model.Providers.WebService.DocumentFlow(Me)
@@ -203,7 +203,7 @@ Namespace Model.Providers.WebService
         ''' This property has no summary of its own. It follows the same first-use rule, and its
         ''' type is the WebService DocumentFlowDisplayStatusItem.
         ''' </summary>
-        Public Overrides ReadOnly Property DocumentFlowDisplayStatusItem As Model.Providers.DocumentFlowDisplayStatusItem
+        Public Overrides ReadOnly Property DocumentFlowDisplayStatusItem As Providers.DocumentFlowDisplayStatusItem
             Get
                 If _DocumentFlowDisplayStatusItem Is Nothing Then
                     _DocumentFlowDisplayStatusItem = New GartaNia.Fundamentals.Model.Providers.WebService.DocumentFlowDisplayStatusItem(Me)
@@ -216,7 +216,7 @@ Namespace Model.Providers.WebService
         ''' <summary>
         ''' property provider. Return the right provider for DocumentFlowPredefinedActor
         ''' </summary>
-        Public Overrides ReadOnly Property DocumentFlowPredefinedActor() As GartaNia.Fundamentals.Model.Providers.DocumentFlowPredefinedActor
+        Public Overrides ReadOnly Property DocumentFlowPredefinedActor() As Providers.DocumentFlowPredefinedActor
             Get
                 If _DocumentFlowPredefinedActor Is Nothing Then
                     _DocumentFlowPredefinedActor = New GartaNia.Fundamentals.Model.Providers.WebService.DocumentFlowPredefinedActor(Me)
@@ -228,7 +228,7 @@ Namespace Model.Providers.WebService
         ''' <summary>
         ''' property provider. Return the right provider for DocumentFlowResponseType
         ''' </summary>
-        Public Overrides ReadOnly Property DocumentFlowResponseType() As GartaNia.Fundamentals.Model.Providers.DocumentFlowResponseType
+        Public Overrides ReadOnly Property DocumentFlowResponseType() As Providers.DocumentFlowResponseType
             Get
                 If _DocumentFlowResponseType Is Nothing Then
                     _DocumentFlowResponseType = New GartaNia.Fundamentals.Model.Providers.WebService.DocumentFlowResponseType(Me)
@@ -240,7 +240,7 @@ Namespace Model.Providers.WebService
         ''' <summary>
         ''' property provider. Return the right provider for DocumentFlowAction
         ''' </summary>
-        Public Overrides ReadOnly Property DocumentFlowAction() As GartaNia.Fundamentals.Model.Providers.DocumentFlowAction
+        Public Overrides ReadOnly Property DocumentFlowAction() As Providers.DocumentFlowAction
             Get
                 If _DocumentFlowAction Is Nothing Then
                     _DocumentFlowAction = New GartaNia.Fundamentals.Model.Providers.WebService.DocumentFlowAction(Me)
@@ -252,7 +252,7 @@ Namespace Model.Providers.WebService
         ''' <summary>
         ''' property provider. Return the right provider for FileType
         ''' </summary>
-        Public Overrides ReadOnly Property FileType() As GartaNia.Fundamentals.Model.Providers.FileType
+        Public Overrides ReadOnly Property FileType() As Providers.FileType
             Get
                 If _FileType Is Nothing Then
                     _FileType = New GartaNia.Fundamentals.Model.Providers.WebService.FileType(Me)
@@ -264,7 +264,7 @@ Namespace Model.Providers.WebService
         ''' <summary>
         ''' property provider. Return the right provider for FileStatus
         ''' </summary>
-        Public Overrides ReadOnly Property FileStatus() As GartaNia.Fundamentals.Model.Providers.FileStatus
+        Public Overrides ReadOnly Property FileStatus() As Providers.FileStatus
             Get
                 If _FileStatus Is Nothing Then
                     _FileStatus = New GartaNia.Fundamentals.Model.Providers.WebService.FileStatus(Me)
@@ -273,7 +273,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property GeneralNotificationLink As Model.Providers.GeneralNotificationLink
+        Public Overrides ReadOnly Property GeneralNotificationLink As Providers.GeneralNotificationLink
             Get
                 If _GeneralNotificationLink Is Nothing Then
                     _GeneralNotificationLink = New GartaNia.Fundamentals.Model.Providers.WebService.GeneralNotificationLink(Me)
@@ -283,7 +283,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property TaskType As Model.Providers.TaskType
+        Public Overrides ReadOnly Property TaskType As Providers.TaskType
             Get
                 If _TaskType Is Nothing Then
                     _TaskType = New GartaNia.Fundamentals.Model.Providers.WebService.TaskType(Me)
@@ -293,7 +293,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property GeneralNotificationType As Model.Providers.GeneralNotificationType
+        Public Overrides ReadOnly Property GeneralNotificationType As Providers.GeneralNotificationType
             Get
                 If _GeneralNotificationType Is Nothing Then
                     _GeneralNotificationType = New GartaNia.Fundamentals.Model.Providers.WebService.GeneralNotificationType(Me)
@@ -306,7 +306,7 @@ Namespace Model.Providers.WebService
         ''' <summary>
         ''' property provider. Return the right provider for File
         ''' </summary>
-        Public Overrides ReadOnly Property File() As GartaNia.Fundamentals.Model.Providers.File
+        Public Overrides ReadOnly Property File() As Providers.File
             Get
                 If _File Is Nothing Then
                     _File = New GartaNia.Fundamentals.Model.Providers.WebService.File(Me)
@@ -314,7 +314,7 @@ Namespace Model.Providers.WebService
                 Return _File
             End Get
         End Property
-        Public Overrides ReadOnly Property FileFolder As Model.Providers.FileFolder
+        Public Overrides ReadOnly Property FileFolder As Providers.FileFolder
             Get
                 If _FileFolder Is Nothing Then
                     _FileFolder = New GartaNia.Fundamentals.Model.Providers.WebService.FileFolder(Me)
@@ -327,7 +327,7 @@ Namespace Model.Providers.WebService
         ''' Model.Providers.Search or Model.Providers.SearchFilter. The objects they hold come from
         ''' the WebService namespace.
         ''' </summary>
-        Public Overrides ReadOnly Property Search() As Model.Providers.Search.Search
+        Public Overrides ReadOnly Property Search() As Providers.Search.Search
             Get
                 If _Search Is Nothing Then
                     _Search = New GartaNia.Fundamentals.Model.Providers.WebService.Search(Me)
@@ -335,7 +335,7 @@ Namespace Model.Providers.WebService
                 Return _Search
             End Get
         End Property
-        Public Overrides ReadOnly Property SearchFilterItem() As Model.Providers.SearchFilter.SearchFilterItem
+        Public Overrides ReadOnly Property SearchFilterItem() As Providers.SearchFilter.SearchFilterItem
             Get
                 If _SearchFilterItem Is Nothing Then
                     _SearchFilterItem = New GartaNia.Fundamentals.Model.Providers.WebService.SearchFilterItem(Me)
@@ -343,7 +343,7 @@ Namespace Model.Providers.WebService
                 Return _SearchFilterItem
             End Get
         End Property
-        Public Overrides ReadOnly Property UserToken() As GartaNia.Fundamentals.Model.Providers.UserToken
+        Public Overrides ReadOnly Property UserToken() As Providers.UserToken
             Get
                 If _UserToken Is Nothing Then
                     _UserToken = New GartaNia.Fundamentals.Model.Providers.WebService.UserToken(Me)
@@ -351,7 +351,7 @@ Namespace Model.Providers.WebService
                 Return _UserToken
             End Get
         End Property
-        Public Overrides ReadOnly Property SearchPreferences() As Model.Providers.Search.SearchPreferences
+        Public Overrides ReadOnly Property SearchPreferences() As Providers.Search.SearchPreferences
             Get
                 If _SearchPreferences Is Nothing Then
                     _SearchPreferences = New GartaNia.Fundamentals.Model.Providers.WebService.SearchPreferences(Me)
@@ -359,7 +359,7 @@ Namespace Model.Providers.WebService
                 Return _SearchPreferences
             End Get
         End Property
-        Public Overrides ReadOnly Property SearchResult() As Model.Providers.Search.SearchResult
+        Public Overrides ReadOnly Property SearchResult() As Providers.Search.SearchResult
             Get
                 If _SearchResult Is Nothing Then
                     _SearchResult = New GartaNia.Fundamentals.Model.Providers.WebService.SearchResult(Me)
@@ -367,7 +367,7 @@ Namespace Model.Providers.WebService
                 Return _SearchResult
             End Get
         End Property
-        Public Overrides ReadOnly Property SearchCriteria() As Model.Providers.Search.SearchCriteria
+        Public Overrides ReadOnly Property SearchCriteria() As Providers.Search.SearchCriteria
             Get
                 If _SearchCriteria Is Nothing Then
                     _SearchCriteria = New GartaNia.Fundamentals.Model.Providers.WebService.SearchCriteria(Me)
@@ -388,7 +388,7 @@ Namespace Model.Providers.WebService
                 Return _SearchResultView
             End Get
         End Property
-        Public Overrides ReadOnly Property SearchResultViewColumn() As Model.Providers.SearchResultViewColumn
+        Public Overrides ReadOnly Property SearchResultViewColumn() As Providers.SearchResultViewColumn
             Get
                 If _SearchResultViewColumn Is Nothing Then
                     _SearchResultViewColumn = New GartaNia.Fundamentals.Model.Providers.WebService.SearchResultViewColumn(Me)
@@ -396,7 +396,7 @@ Namespace Model.Providers.WebService
                 Return _SearchResultViewColumn
             End Get
         End Property
-        Public Overrides ReadOnly Property UserInformation As Model.Providers.Users.UserInformation
+        Public Overrides ReadOnly Property UserInformation As Providers.Users.UserInformation
             Get
                 If _UserInformation Is Nothing Then
                     _UserInformation = New GartaNia.Fundamentals.Model.Providers.WebService.UserInformation(Me)
@@ -409,7 +409,7 @@ Namespace Model.Providers.WebService
         ''' DocumentVersion and DocumentVersionForDocumentDataMove are separate properties with
         ''' separate fields. Reading one never creates the other.
         ''' </summary>
-        Public Overrides ReadOnly Property DocumentVersion As Model.Providers.DocumentVersion
+        Public Overrides ReadOnly Property DocumentVersion As Providers.DocumentVersion
             Get
                 If _DocumentVersion Is Nothing Then
                     ' Webservice and WebService name the same namespace, because Visual Basic
@@ -422,7 +422,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property DocumentVersionForDocumentDataMove As Model.Providers.DocumentVersionForDocumentDataMove
+        Public Overrides ReadOnly Property DocumentVersionForDocumentDataMove As Providers.DocumentVersionForDocumentDataMove
             Get
                 If _DocumentVersionForDocumentDataMove Is Nothing Then
                     _DocumentVersionForDocumentDataMove = New Webservice.DocumentVersionForDocumentDataMove(Me)
@@ -432,7 +432,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property DocumentStatus As Model.Providers.DocumentStatus
+        Public Overrides ReadOnly Property DocumentStatus As Providers.DocumentStatus
             Get
                 If _DocumentStatus Is Nothing Then
                     _DocumentStatus = New Webservice.DocumentStatus(Me)
@@ -441,7 +441,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property DocumentStatusProperty As Model.Providers.DocumentStatusProperty
+        Public Overrides ReadOnly Property DocumentStatusProperty As Providers.DocumentStatusProperty
             Get
                 If _DocumentStatusProperty Is Nothing Then
                     _DocumentStatusProperty = New Webservice.DocumentStatusProperty(Me)
@@ -450,7 +450,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property DocumentStatusPropertyDocumentStatus As Model.Providers.DocumentStatusPropertyDocumentStatus
+        Public Overrides ReadOnly Property DocumentStatusPropertyDocumentStatus As Providers.DocumentStatusPropertyDocumentStatus
             Get
                 If _DocumentStatusPropertyDocumentStatus Is Nothing Then
                     _DocumentStatusPropertyDocumentStatus = New Webservice.DocumentStatusPropertyDocumentStatus(Me)
@@ -459,7 +459,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property DocumentDirection As Model.Providers.DocumentDirection
+        Public Overrides ReadOnly Property DocumentDirection As Providers.DocumentDirection
             Get
                 If _DocumentDirection Is Nothing Then
                     _DocumentDirection = New GartaNia.Fundamentals.Model.Providers.WebService.DocumentDirection(Me)
@@ -468,7 +468,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property PathElement As Model.Providers.PathElement
+        Public Overrides ReadOnly Property PathElement As Providers.PathElement
             Get
                 If _PathElement Is Nothing Then
                     _PathElement = New Webservice.PathElement(Me)
@@ -481,7 +481,7 @@ Namespace Model.Providers.WebService
         ''' The indexing services come from the WebService.Indexing namespace and are returned as
         ''' Model.Providers.Indexing types.
         ''' </summary>
-        Public Overrides ReadOnly Property DocumentIndexing As Model.Providers.Indexing.DocumentIndexing
+        Public Overrides ReadOnly Property DocumentIndexing As Providers.Indexing.DocumentIndexing
             Get
                 If _DocumentIndexing Is Nothing Then
                     _DocumentIndexing = New GartaNia.Fundamentals.Model.Providers.WebService.Indexing.DocumentIndexing(Me)
@@ -490,7 +490,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property UnusedIndexes As Model.Providers.Indexing.UnusedIndexes
+        Public Overrides ReadOnly Property UnusedIndexes As Providers.Indexing.UnusedIndexes
             Get
                 If _UnusedIndexes Is Nothing Then
                     _UnusedIndexes = New GartaNia.Fundamentals.Model.Providers.WebService.Indexing.UnusedIndexes(Me)
@@ -503,7 +503,7 @@ Namespace Model.Providers.WebService
         ''' Address, EmailAddress and Phone are built from Users types. The matching AddressType,
         ''' EmailAddressType and PhoneType further down are built from AddressBook types.
         ''' </summary>
-        Public Overrides ReadOnly Property Address() As Model.Providers.Users.Address
+        Public Overrides ReadOnly Property Address() As Providers.Users.Address
             Get
                 If _Address Is Nothing Then
                     _Address = New Users.Address(Me)
@@ -512,7 +512,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property EmailAddress() As Model.Providers.Users.EmailAddress
+        Public Overrides ReadOnly Property EmailAddress() As Providers.Users.EmailAddress
             Get
                 If _EmailAddress Is Nothing Then
                     _EmailAddress = New Users.EmailAddress(Me)
@@ -521,7 +521,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property Phone() As Model.Providers.Users.Phone
+        Public Overrides ReadOnly Property Phone() As Providers.Users.Phone
             Get
                 If _Phone Is Nothing Then
                     _Phone = New Users.Phone(Me)
@@ -530,7 +530,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property AddressType() As Model.Providers.AddressBook.AddressType
+        Public Overrides ReadOnly Property AddressType() As Providers.AddressBook.AddressType
             Get
                 If _AddressType Is Nothing Then
                     _AddressType = New AddressBook.AddressType(Me)
@@ -539,7 +539,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property EmailAddressType() As Model.Providers.AddressBook.EmailAddressType
+        Public Overrides ReadOnly Property EmailAddressType() As Providers.AddressBook.EmailAddressType
             Get
                 If _EmailAddressType Is Nothing Then
                     _EmailAddressType = New AddressBook.EmailAddressType(Me)
@@ -548,7 +548,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property PhoneType() As Model.Providers.AddressBook.PhoneType
+        Public Overrides ReadOnly Property PhoneType() As Providers.AddressBook.PhoneType
             Get
                 If _PhoneType Is Nothing Then
                     _PhoneType = New AddressBook.PhoneType(Me)
@@ -557,7 +557,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property PropertyProfile() As Model.Providers.MicrosoftOfficeProperty.PropertyProfile
+        Public Overrides ReadOnly Property PropertyProfile() As Providers.MicrosoftOfficeProperty.PropertyProfile
             Get
                 If _PropertyProfile Is Nothing Then
                     _PropertyProfile = New GartaNia.Fundamentals.Model.Providers.WebService.MicrosoftOfficeProperty.PropertyProfile(Me)
@@ -584,7 +584,7 @@ Namespace Model.Providers.WebService
         ''' DestinationLog is built from the WebService.Email namespace and returned as the
         ''' Model.Providers.Email type.
         ''' </summary>
-        Public Overrides ReadOnly Property DestinationLog As Model.Providers.Email.DestinationLog
+        Public Overrides ReadOnly Property DestinationLog As Providers.Email.DestinationLog
             Get
                 If _DestinationLog Is Nothing Then
                     _DestinationLog = New GartaNia.Fundamentals.Model.Providers.WebService.Email.DestinationLog(Me)
@@ -599,7 +599,7 @@ Namespace Model.Providers.WebService
         ''' with PersonPart in the same way, so search by the type name when looking for the
         ''' implementation.
         ''' </summary>
-        Public Overrides ReadOnly Property Company As Model.Providers.CompanyPart
+        Public Overrides ReadOnly Property Company As Providers.CompanyPart
             Get
                 If _Company Is Nothing Then
                     _Company = New WebService.CompanyPart(Me)
@@ -608,7 +608,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property Person As Model.Providers.PersonPart
+        Public Overrides ReadOnly Property Person As Providers.PersonPart
             Get
                 If _Person Is Nothing Then
                     _Person = New WebService.PersonPart(Me)
@@ -621,7 +621,7 @@ Namespace Model.Providers.WebService
         ''' <summary>
         ''' DocumentStore follows the same first-use rule as the other properties.
         ''' </summary>
-        Public Overrides ReadOnly Property DocumentStore As Model.Providers.DocumentStore
+        Public Overrides ReadOnly Property DocumentStore As Providers.DocumentStore
             Get
                 If _DocumentStore Is Nothing Then
                     _DocumentStore = New WebService.DocumentStore(Me)
@@ -635,7 +635,7 @@ Namespace Model.Providers.WebService
         ''' Item and TaxonomyType are built from the WebService.Taxonomy namespace. The property
         ''' name Item is generic, so its declared type is the place to look to tell it apart.
         ''' </summary>
-        Public Overrides ReadOnly Property Item As Model.Providers.Taxonomy.Item
+        Public Overrides ReadOnly Property Item As Providers.Taxonomy.Item
             Get
                 If _Item Is Nothing Then
                     _Item = New WebService.Taxonomy.Item(Me)
@@ -644,7 +644,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property TaxonomyType As Model.Providers.Taxonomy.TaxonomyType
+        Public Overrides ReadOnly Property TaxonomyType As Providers.Taxonomy.TaxonomyType
             Get
                 If _TaxonomyType Is Nothing Then
                     _TaxonomyType = New WebService.Taxonomy.TaxonomyType(Me)
@@ -657,7 +657,7 @@ Namespace Model.Providers.WebService
         ''' NotificationReminder and NotificationReminderLog are separate services with separate
         ''' fields. Creating one does not create the other.
         ''' </summary>
-        Public Overrides ReadOnly Property NotificationReminder As Model.Providers.NotificationReminder
+        Public Overrides ReadOnly Property NotificationReminder As Providers.NotificationReminder
             Get
                 If _NotificationReminder Is Nothing Then
                     _NotificationReminder = New WebService.NotificationReminder(Me)
@@ -666,7 +666,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property NotificationReminderLog() As Model.Providers.NotificationReminderLog
+        Public Overrides ReadOnly Property NotificationReminderLog() As Providers.NotificationReminderLog
             Get
                 If _NotificationReminderLog Is Nothing Then
                     _NotificationReminderLog = New WebService.NotificationReminderLog(Me)
@@ -679,7 +679,7 @@ Namespace Model.Providers.WebService
         ''' Notification, Conversation and NotificationReference each keep their own cached instance
         ''' on this Provider.
         ''' </summary>
-        Public Overrides ReadOnly Property Notification As Model.Providers.Notification
+        Public Overrides ReadOnly Property Notification As Providers.Notification
             Get
                 If _Notification Is Nothing Then
                     _Notification = New WebService.Notification(Me)
@@ -689,7 +689,7 @@ Namespace Model.Providers.WebService
 
         End Property
 
-        Public Overrides ReadOnly Property Conversation As Model.Providers.Conversation
+        Public Overrides ReadOnly Property Conversation As Providers.Conversation
             Get
                 If _Conversation Is Nothing Then
                     _Conversation = New WebService.Conversation(Me)
@@ -698,7 +698,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property NotificationReference As Model.Providers.NotificationReference
+        Public Overrides ReadOnly Property NotificationReference As Providers.NotificationReference
             Get
                 If _NotificationReference Is Nothing Then
                     _NotificationReference = New WebService.NotificationReference(Me)
@@ -707,7 +707,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property MostRecentlyUsed As Model.Providers.MostRecentlyUsed
+        Public Overrides ReadOnly Property MostRecentlyUsed As Providers.MostRecentlyUsed
             Get
                 If _MostRecentlyUsed Is Nothing Then
                     _MostRecentlyUsed = New WebService.MostRecentlyUsed(Me)
@@ -716,7 +716,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property OrganizationalUnit As Model.Providers.OrganizationalUnit
+        Public Overrides ReadOnly Property OrganizationalUnit As Providers.OrganizationalUnit
             Get
                 If _OrganizationalUnit Is Nothing Then
                     _OrganizationalUnit = New WebService.OrganizationalUnit(Me)
@@ -725,7 +725,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property OrganizationalUnitFolder As Model.Providers.OrganizationalUnitFolder
+        Public Overrides ReadOnly Property OrganizationalUnitFolder As Providers.OrganizationalUnitFolder
             Get
                 If _OrganizationalUnitFolder Is Nothing Then
                     _OrganizationalUnitFolder = New WebService.OrganizationalUnitFolder(Me)
@@ -734,7 +734,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property Permission As Model.Providers.Permission
+        Public Overrides ReadOnly Property Permission As Providers.Permission
             Get
                 If _Permission Is Nothing Then
                     _Permission = New WebService.Permission(Me)
@@ -756,7 +756,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property Role As Model.Providers.Role
+        Public Overrides ReadOnly Property Role As Providers.Role
             Get
                 If _Role Is Nothing Then
                     _Role = New WebService.Role(Me)
@@ -765,7 +765,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property RoleForItemSearchEntry As Model.Providers.RoleForItemSearchEntry
+        Public Overrides ReadOnly Property RoleForItemSearchEntry As Providers.RoleForItemSearchEntry
             Get
                 If _RoleForItemSearchEntry Is Nothing Then
                     _RoleForItemSearchEntry = New WebService.RoleForItemSearchEntry(Me)
@@ -777,7 +777,7 @@ Namespace Model.Providers.WebService
         ''' <summary>
         ''' User and Group are built from Users types and returned as Model.Providers.Users types.
         ''' </summary>
-        Public Overrides ReadOnly Property User As Model.Providers.Users.User
+        Public Overrides ReadOnly Property User As Providers.Users.User
             Get
                 If _User Is Nothing Then
                     _User = New Users.User(Me)
@@ -786,7 +786,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property Group As Model.Providers.Users.Group
+        Public Overrides ReadOnly Property Group As Providers.Users.Group
             Get
                 If _Group Is Nothing Then
                     _Group = New Users.Group(Me)
@@ -799,7 +799,7 @@ Namespace Model.Providers.WebService
         ''' Contact and CompanyPersonRelation are built from AddressBook types and returned as
         ''' Model.Providers.AddressBook types.
         ''' </summary>
-        Public Overrides ReadOnly Property Contact As Model.Providers.AddressBook.Contact
+        Public Overrides ReadOnly Property Contact As Providers.AddressBook.Contact
             Get
                 If _Contact Is Nothing Then
                     _Contact = New AddressBook.Contact(Me)
@@ -809,7 +809,7 @@ Namespace Model.Providers.WebService
         End Property
 
 
-        Public Overrides ReadOnly Property CompanyPersonRelation As Model.Providers.AddressBook.CompanyPersonRelation
+        Public Overrides ReadOnly Property CompanyPersonRelation As Providers.AddressBook.CompanyPersonRelation
             Get
                 If _CompanyPersonRelation Is Nothing Then
                     _CompanyPersonRelation = New AddressBook.CompanyPersonRelation(Me)
@@ -817,7 +817,7 @@ Namespace Model.Providers.WebService
                 Return _CompanyPersonRelation
             End Get
         End Property
-        Public Overrides ReadOnly Property ContactSearchResult() As Model.Providers.AddressBook.ContactSearchResult
+        Public Overrides ReadOnly Property ContactSearchResult() As Providers.AddressBook.ContactSearchResult
             Get
                 If _ContactSearchResult Is Nothing Then
                     ' Unlike its neighbours, this instance is built from the

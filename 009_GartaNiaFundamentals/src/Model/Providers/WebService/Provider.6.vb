@@ -34,7 +34,7 @@ Namespace Model.Providers.WebService
         ''' Therefore it is simplyer to address the user preferences from this source.
         ''' </summary>
         ''' <remarks></remarks>
-        Public Overrides ReadOnly Property UserPreferences As Model.Providers.Preferences.UserPreferences
+        Public Overrides ReadOnly Property UserPreferences As Providers.Preferences.UserPreferences
             Get
                 ' Each area is created on first read and cached. This getter assigns the field
                 ' only while it is Nothing, so every later read returns the same object.
@@ -43,7 +43,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property Setting As Model.Providers.Setting.Value
+        Public Overrides ReadOnly Property Setting As Providers.Setting.Value
             Get
                 ' The cached object is typed as Model.Providers.Setting.Value but built from this
                 ' provider's Setting class. Read Setting here, not through a new instance, so all
@@ -53,7 +53,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property SettingLog As Model.Providers.Setting.SettingLog
+        Public Overrides ReadOnly Property SettingLog As Providers.Setting.SettingLog
             Get
                 ' Lazily built like Setting. The two areas are cached separately, so reading one
                 ' does not create the other.
@@ -62,42 +62,42 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property HotKey As Model.Providers.HotKey
+        Public Overrides ReadOnly Property HotKey As Providers.HotKey
             Get
                 If _HotKey Is Nothing Then _HotKey = New HotKey(Me)
                 Return _HotKey
             End Get
         End Property
 
-        Public Overrides ReadOnly Property Test As Model.Providers.Test
+        Public Overrides ReadOnly Property Test As Providers.Test
             Get
                 If _Test Is Nothing Then _Test = New Test(Me)
                 Return _Test
             End Get
         End Property
 
-        Public Overrides ReadOnly Property Label As Model.Providers.Localization.Label
+        Public Overrides ReadOnly Property Label As Providers.Localization.Label
             Get
                 If _Label Is Nothing Then _Label = New Label(Me)
                 Return _Label
             End Get
         End Property
 
-        Public Overrides ReadOnly Property LabelItem As Model.Providers.Localization.LabelItem
+        Public Overrides ReadOnly Property LabelItem As Providers.Localization.LabelItem
             Get
                 If _LabelItem Is Nothing Then _LabelItem = New LabelItem(Me)
                 Return _LabelItem
             End Get
         End Property
 
-        Public Overrides ReadOnly Property CustomLabelItem As Model.Providers.Localization.CustomLabelItem
+        Public Overrides ReadOnly Property CustomLabelItem As Providers.Localization.CustomLabelItem
             Get
                 If _CustomLabelItem Is Nothing Then _CustomLabelItem = New CustomLabelItem(Me)
                 Return _CustomLabelItem
             End Get
         End Property
 
-        Public Overrides ReadOnly Property CustomLabelItemChangeLog As Model.Providers.Localization.CustomLabelItemChangeLog
+        Public Overrides ReadOnly Property CustomLabelItemChangeLog As Providers.Localization.CustomLabelItemChangeLog
             Get
                 ' Built on first read and cached for the life of this provider, the same as the
                 ' other localization areas.
@@ -106,14 +106,14 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property Check As Model.Providers.Check.Check
+        Public Overrides ReadOnly Property Check As Providers.Check.Check
             Get
                 If _Check Is Nothing Then _Check = New Check(Me)
                 Return _Check
             End Get
         End Property
 
-        Public Overrides ReadOnly Property NotificationEmailSentDates As Model.Providers.NotificationEmailSentDates
+        Public Overrides ReadOnly Property NotificationEmailSentDates As Providers.NotificationEmailSentDates
             Get
                 ' Built on first read and cached, so repeated reads return the same object.
                 If _NotificationEmailSentDates Is Nothing Then _NotificationEmailSentDates = New NotificationEmailSentDates(Me)
@@ -121,56 +121,56 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property DocumentExtension As Model.Providers.DocumentExtension
+        Public Overrides ReadOnly Property DocumentExtension As Providers.DocumentExtension
             Get
                 If _DocumentExtension Is Nothing Then _DocumentExtension = New DocumentExtension(Me)
                 Return _DocumentExtension
             End Get
         End Property
 
-        Public Overrides ReadOnly Property DocumentFormat As Model.Providers.DocumentFormat
+        Public Overrides ReadOnly Property DocumentFormat As Providers.DocumentFormat
             Get
                 If _DocumentFormat Is Nothing Then _DocumentFormat = New DocumentFormat(Me)
                 Return _DocumentFormat
             End Get
         End Property
 
-        Public Overrides ReadOnly Property DocumentFormatExtension As Model.Providers.DocumentFormatExtension
+        Public Overrides ReadOnly Property DocumentFormatExtension As Providers.DocumentFormatExtension
             Get
                 If _DocumentFormatExtension Is Nothing Then _DocumentFormatExtension = New DocumentFormatExtension(Me)
                 Return _DocumentFormatExtension
             End Get
         End Property
 
-        Public Overrides ReadOnly Property NumberSeries As Model.Providers.NumberSeries
+        Public Overrides ReadOnly Property NumberSeries As Providers.NumberSeries
             Get
                 If _NumberSeries Is Nothing Then _NumberSeries = New NumberSeries(Me)
                 Return _NumberSeries
             End Get
         End Property
 
-        Public Overrides ReadOnly Property NumberSeriesYear As Model.Providers.NumberSeriesYear
+        Public Overrides ReadOnly Property NumberSeriesYear As Providers.NumberSeriesYear
             Get
                 If _NumberSeriesYear Is Nothing Then _NumberSeriesYear = New NumberSeriesYear(Me)
                 Return _NumberSeriesYear
             End Get
         End Property
 
-        Public Overrides ReadOnly Property GartaniaTracking As Model.Providers.GartaniaTracking
+        Public Overrides ReadOnly Property GartaniaTracking As Providers.GartaniaTracking
             Get
                 If _GartaniaTracking Is Nothing Then _GartaniaTracking = New GartaniaTracking(Me)
                 Return _GartaniaTracking
             End Get
         End Property
 
-        Public Overrides ReadOnly Property EventEntry As Model.Providers.EventEntry
+        Public Overrides ReadOnly Property EventEntry As Providers.EventEntry
             Get
                 If _EventEntry Is Nothing Then _EventEntry = New EventEntry(Me)
                 Return _EventEntry
             End Get
         End Property
 
-        Public Overrides ReadOnly Property ServiceStatus As Model.Providers.ServiceStatus
+        Public Overrides ReadOnly Property ServiceStatus As Providers.ServiceStatus
             Get
                 ' ServiceStatus and Service are cached in separate fields. Reading one never
                 ' builds the other.
@@ -179,35 +179,35 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property Service As Model.Providers.Service
+        Public Overrides ReadOnly Property Service As Providers.Service
             Get
                 If _Service Is Nothing Then _Service = New Service(Me)
                 Return _Service
             End Get
         End Property
 
-        Public Overrides ReadOnly Property Diagnostics As Model.Providers.Diagnostics
+        Public Overrides ReadOnly Property Diagnostics As Providers.Diagnostics
             Get
                 If _Diagnostics Is Nothing Then _Diagnostics = New Diagnostics(Me)
                 Return _Diagnostics
             End Get
         End Property
 
-        Public Overrides ReadOnly Property FileTypeFolder As Model.Providers.FileTypeFolder
+        Public Overrides ReadOnly Property FileTypeFolder As Providers.FileTypeFolder
             Get
                 If _FileTypeFolder Is Nothing Then _FileTypeFolder = New FileTypeFolder(Me)
                 Return _FileTypeFolder
             End Get
         End Property
 
-        Public Overrides ReadOnly Property FileTypeTemplateDocument As Model.Providers.FileTypeTemplateDocument
+        Public Overrides ReadOnly Property FileTypeTemplateDocument As Providers.FileTypeTemplateDocument
             Get
                 If _FileTypeTemplateDocument Is Nothing Then _FileTypeTemplateDocument = New FileTypeTemplateDocument(Me)
                 Return _FileTypeTemplateDocument
             End Get
         End Property
 
-        Public Overrides ReadOnly Property Instance As Model.Providers.Instance
+        Public Overrides ReadOnly Property Instance As Providers.Instance
             Get
                 ' The same object is returned on every read after the first.
                 If _Instance Is Nothing Then _Instance = New Instance(Me)
@@ -215,7 +215,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property EncryptContract As Model.Providers.EncryptContract
+        Public Overrides ReadOnly Property EncryptContract As Providers.EncryptContract
             Get
                 ' Built on first read and cached like the other areas.
                 If _EncryptContract Is Nothing Then _EncryptContract = New EncryptContract(Me)
@@ -223,56 +223,56 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property View As Model.Providers.View
+        Public Overrides ReadOnly Property View As Providers.View
             Get
                 If _View Is Nothing Then _View = New View(Me)
                 Return _View
             End Get
         End Property
 
-        Public Overrides ReadOnly Property ViewStatus As Model.Providers.ViewStatus
+        Public Overrides ReadOnly Property ViewStatus As Providers.ViewStatus
             Get
                 If _ViewStatus Is Nothing Then _ViewStatus = New ViewStatus(Me)
                 Return _ViewStatus
             End Get
         End Property
 
-        Public Overrides ReadOnly Property ArchiveFolder As Model.Providers.ArchiveFolder
+        Public Overrides ReadOnly Property ArchiveFolder As Providers.ArchiveFolder
             Get
                 If _ArchiveFolder Is Nothing Then _ArchiveFolder = New ArchiveFolder(Me)
                 Return _ArchiveFolder
             End Get
         End Property
 
-        Public Overrides ReadOnly Property NotificationFolder As Model.Providers.NotificationFolder
+        Public Overrides ReadOnly Property NotificationFolder As Providers.NotificationFolder
             Get
                 If _NotificationFolder Is Nothing Then _NotificationFolder = New NotificationFolder(Me)
                 Return _NotificationFolder
             End Get
         End Property
 
-        Public Overrides ReadOnly Property DocumentFlowFolder As Model.Providers.DocumentFlowFolder
+        Public Overrides ReadOnly Property DocumentFlowFolder As Providers.DocumentFlowFolder
             Get
                 If _DocumentFlowFolder Is Nothing Then _DocumentFlowFolder = New DocumentFlowFolder(Me)
                 Return _DocumentFlowFolder
             End Get
         End Property
 
-        Public Overrides ReadOnly Property AutomaticDiscardingArchiveFolder As Model.Providers.AutomaticDiscardingArchiveFolder
+        Public Overrides ReadOnly Property AutomaticDiscardingArchiveFolder As Providers.AutomaticDiscardingArchiveFolder
             Get
                 If _AutomaticDiscardingArchiveFolder Is Nothing Then _AutomaticDiscardingArchiveFolder = New AutomaticDiscardingArchiveFolder(Me)
                 Return _AutomaticDiscardingArchiveFolder
             End Get
         End Property
 
-        Public Overrides ReadOnly Property TemplateArchiveFolder As Model.Providers.TemplateArchiveFolder
+        Public Overrides ReadOnly Property TemplateArchiveFolder As Providers.TemplateArchiveFolder
             Get
                 If _TemplateArchiveFolder Is Nothing Then _TemplateArchiveFolder = New TemplateArchiveFolder(Me)
                 Return _TemplateArchiveFolder
             End Get
         End Property
 
-        Public Overrides ReadOnly Property ContactType As Model.Providers.AddressBook.ContactType
+        Public Overrides ReadOnly Property ContactType As Providers.AddressBook.ContactType
             Get
                 ' The address-book areas each get their own cached object, and all of them receive
                 ' this provider.
@@ -281,21 +281,21 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property ContactPosition As Model.Providers.AddressBook.ContactPosition
+        Public Overrides ReadOnly Property ContactPosition As Providers.AddressBook.ContactPosition
             Get
                 If _ContactPosition Is Nothing Then _ContactPosition = New ContactPosition(Me)
                 Return _ContactPosition
             End Get
         End Property
 
-        Public Overrides ReadOnly Property LogEntry As Model.Providers.Log.LogEntry
+        Public Overrides ReadOnly Property LogEntry As Providers.Log.LogEntry
             Get
                 If _LogEntry Is Nothing Then _LogEntry = New LogEntry(Me)
                 Return _LogEntry
             End Get
         End Property
 
-        Public Overrides ReadOnly Property LogMerge As Model.Providers.Log.LogMerge
+        Public Overrides ReadOnly Property LogMerge As Providers.Log.LogMerge
             Get
                 ' The Webservice qualifier selects the web-service implementation. The imported
                 ' Model.Providers.Log namespace holds a LogMerge type as well, as the return type
@@ -305,7 +305,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property LogException As Model.Providers.Log.LogException
+        Public Overrides ReadOnly Property LogException As Providers.Log.LogException
             Get
                 ' Qualified for the same reason as LogMerge. Model.Providers.Log also declares a
                 ' LogException, so the plain name would not say which class to build.
@@ -314,7 +314,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property PermissionLogEntry As Model.Providers.Log.PermissionLogEntry
+        Public Overrides ReadOnly Property PermissionLogEntry As Providers.Log.PermissionLogEntry
             Get
                 ' No qualifier is used here, unlike the other log areas, so the simple name
                 ' PermissionLogEntry decides which class is built.
@@ -323,7 +323,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property ModificationLog As Model.Providers.Log.ModificationLog
+        Public Overrides ReadOnly Property ModificationLog As Providers.Log.ModificationLog
             Get
                 ' Qualified because Model.Providers.Log.ModificationLog is imported under the same
                 ' simple name. Dropping the prefix would lose the choice of the web-service class.
@@ -332,7 +332,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property OfflineModificationLog As Model.Providers.Log.OfflineModificationLog
+        Public Overrides ReadOnly Property OfflineModificationLog As Providers.Log.OfflineModificationLog
             Get
                 ' The prefix keeps the web-service OfflineModificationLog apart from the imported
                 ' Model.Providers.Log type of the same name.
@@ -341,7 +341,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property OUFolder As Model.Providers.OUFolder
+        Public Overrides ReadOnly Property OUFolder As Providers.OUFolder
             Get
                 ' Built on first read, then reused.
                 If _OUFolder Is Nothing Then _OUFolder = New OUFolder(Me)
@@ -349,28 +349,28 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property Note As Model.Providers.Note
+        Public Overrides ReadOnly Property Note As Providers.Note
             Get
                 If _Note Is Nothing Then _Note = New Note(Me)
                 Return _Note
             End Get
         End Property
 
-        Public Overrides ReadOnly Property NoteType As Model.Providers.NoteType
+        Public Overrides ReadOnly Property NoteType As Providers.NoteType
             Get
                 If _NoteType Is Nothing Then _NoteType = New NoteType(Me)
                 Return _NoteType
             End Get
         End Property
 
-        Public Overrides ReadOnly Property OutlookAppointment As Model.Providers.OutlookAppointment
+        Public Overrides ReadOnly Property OutlookAppointment As Providers.OutlookAppointment
             Get
                 If _OutlookAppointment Is Nothing Then _OutlookAppointment = New OutlookAppointment(Me)
                 Return _OutlookAppointment
             End Get
         End Property
 
-        Public Overrides ReadOnly Property RecycleBinQueueEntry As Model.Providers.RecycleBin.QueueEntry
+        Public Overrides ReadOnly Property RecycleBinQueueEntry As Providers.RecycleBin.QueueEntry
             Get
                 ' The wsd alias names the web-service QueueEntry. The return type's
                 ' Model.Providers.RecycleBin namespace uses the same class name.
@@ -379,7 +379,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property ConversationV2 As Model.Providers.ConversationV2.Conversation
+        Public Overrides ReadOnly Property ConversationV2 As Providers.ConversationV2.Conversation
             Get
                 ' The alias is needed because the model side has a ConversationV2.Conversation
                 ' with the same path shape under Model.Providers.
@@ -388,7 +388,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property MapOverlay As Model.Providers.MapOverlay
+        Public Overrides ReadOnly Property MapOverlay As Providers.MapOverlay
             Get
                 ' Built on first read, then reused.
                 If _MapOverlay Is Nothing Then _MapOverlay = New MapOverlay(Me)
@@ -468,7 +468,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property Survey As Model.Providers.Survey
+        Public Overrides ReadOnly Property Survey As Providers.Survey
             Get
                 ' Survey is built and cached, while its neighbours in this block throw.
                 If _Survey Is Nothing Then _Survey = New Survey(Me)
@@ -530,7 +530,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property LicenseManager_Country As Model.Providers.LicenseManager.Country
+        Public Overrides ReadOnly Property LicenseManager_Country As Providers.LicenseManager.Country
             Get
                 ' Throws on every read, with no message. AddressBook.Country is unaffected and is
                 ' built normally.
@@ -545,7 +545,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property Report As Model.Providers.Report
+        Public Overrides ReadOnly Property Report As Providers.Report
             Get
                 ' Report is built and cached, while ReportCustomer, ReportVersion and
                 ' ReportDownloadsLog throw.
@@ -575,21 +575,21 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property FormFolder As Model.Providers.FormFolder
+        Public Overrides ReadOnly Property FormFolder As Providers.FormFolder
             Get
                 If _FormFolder Is Nothing Then _FormFolder = New FormFolder(Me)
                 Return _FormFolder
             End Get
         End Property
 
-        Public Overrides ReadOnly Property FormData As Model.Providers.FormData
+        Public Overrides ReadOnly Property FormData As Providers.FormData
             Get
                 If _FormData Is Nothing Then _FormData = New FormData(Me)
                 Return _FormData
             End Get
         End Property
 
-        Public Overrides ReadOnly Property SQLView As Model.Providers.SQLView
+        Public Overrides ReadOnly Property SQLView As Providers.SQLView
             Get
                 ' The field is _SqlView while the property is SQLView. Visual Basic ignores case,
                 ' so both spellings name the same members.
@@ -598,7 +598,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property NextFormCriteria As Model.Providers.MetaForms.NextFormCriteria
+        Public Overrides ReadOnly Property NextFormCriteria As Providers.MetaForms.NextFormCriteria
             Get
                 ' The alias targets the web-service NextFormCriteria. Model.Providers.MetaForms is
                 ' imported and holds the same name.
@@ -607,14 +607,14 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property AddressFormat As Model.Providers.AddressBook.AddressFormat
+        Public Overrides ReadOnly Property AddressFormat As Providers.AddressBook.AddressFormat
             Get
                 If _AddressFormat Is Nothing Then _AddressFormat = New AddressFormat(Me)
                 Return _AddressFormat
             End Get
         End Property
 
-        Public Overrides ReadOnly Property AddressFormatCountry As Model.Providers.AddressBook.AddressFormatCountry
+        Public Overrides ReadOnly Property AddressFormatCountry As Providers.AddressBook.AddressFormatCountry
             Get
                 ' The field and the class are spelled AddressFormatContry, unlike the property.
                 ' Look for that spelling when tracing this area.
@@ -623,21 +623,21 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property Country As Model.Providers.AddressBook.Country
+        Public Overrides ReadOnly Property Country As Providers.AddressBook.Country
             Get
                 If _Country Is Nothing Then _Country = New Country(Me)
                 Return _Country
             End Get
         End Property
 
-        Public Overrides ReadOnly Property CountryAlias As Model.Providers.AddressBook.CountryAlias
+        Public Overrides ReadOnly Property CountryAlias As Providers.AddressBook.CountryAlias
             Get
                 If _CountryAlias Is Nothing Then _CountryAlias = New CountryAlias(Me)
                 Return _CountryAlias
             End Get
         End Property
 
-        Public Overrides ReadOnly Property TelleRaAddressBook As Model.Providers.AddressBook.TelleRaAddressBook
+        Public Overrides ReadOnly Property TelleRaAddressBook As Providers.AddressBook.TelleRaAddressBook
             Get
                 ' Throws on every read, with no message. The other address-book areas in this
                 ' class are built normally.
@@ -652,21 +652,21 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property TabItem As Model.Providers.Designer.TabItem
+        Public Overrides ReadOnly Property TabItem As Providers.Designer.TabItem
             Get
                 If _TabItem Is Nothing Then _TabItem = New TabItem(Me)
                 Return _TabItem
             End Get
         End Property
 
-        Public Overrides ReadOnly Property XamlControl As Model.Providers.Designer.XamlControl
+        Public Overrides ReadOnly Property XamlControl As Providers.Designer.XamlControl
             Get
                 If _XamlControl Is Nothing Then _XamlControl = New XamlControl(Me)
                 Return _XamlControl
             End Get
         End Property
 
-        Public Overrides ReadOnly Property UserDefinedMenu As Model.Providers.Menu.UserDefinedMenu
+        Public Overrides ReadOnly Property UserDefinedMenu As Providers.Menu.UserDefinedMenu
             Get
                 ' The alias is needed because Model.Providers.Menu is imported and also declares
                 ' UserDefinedMenu.
@@ -675,7 +675,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property UserDefinedMenuItem As Model.Providers.Menu.UserDefinedMenuItem
+        Public Overrides ReadOnly Property UserDefinedMenuItem As Providers.Menu.UserDefinedMenuItem
             Get
                 ' Qualified through wsd for the same reason as UserDefinedMenu.
                 If _UserDefinedMenuItem Is Nothing Then _UserDefinedMenuItem = New wsd.Menu.UserDefinedMenuItem(Me)
@@ -683,7 +683,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property NodeBase As Model.Providers.Nodes.NodeBase
+        Public Overrides ReadOnly Property NodeBase As Providers.Nodes.NodeBase
             Get
                 ' The nodes area is created once, passing this provider.
                 If _NodeBase Is Nothing Then _NodeBase = New NodeBase(Me)
@@ -691,28 +691,28 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property TaskList As Model.Providers.TaskList
+        Public Overrides ReadOnly Property TaskList As Providers.TaskList
             Get
                 If _TaskList Is Nothing Then _TaskList = New TaskList(Me)
                 Return _TaskList
             End Get
         End Property
 
-        Public Overrides ReadOnly Property FileStatusProperty As Model.Providers.FileStatusProperty
+        Public Overrides ReadOnly Property FileStatusProperty As Providers.FileStatusProperty
             Get
                 If _FileStatusProperty Is Nothing Then _FileStatusProperty = New FileStatusProperty(Me)
                 Return _FileStatusProperty
             End Get
         End Property
 
-        Public Overrides ReadOnly Property FileStatusPropertyFileStatus As Model.Providers.FileStatusPropertyFileStatus
+        Public Overrides ReadOnly Property FileStatusPropertyFileStatus As Providers.FileStatusPropertyFileStatus
             Get
                 If _FileStatusPropertyFileStatus Is Nothing Then _FileStatusPropertyFileStatus = New FileStatusPropertyFileStatus(Me)
                 Return _FileStatusPropertyFileStatus
             End Get
         End Property
 
-        Public Overrides ReadOnly Property MailListType As Model.Providers.MailList.MailListType
+        Public Overrides ReadOnly Property MailListType As Providers.MailList.MailListType
             Get
                 ' Model.Providers.MailList is imported, so the wsd alias chooses the web-service
                 ' MailListType.
@@ -721,7 +721,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property DocumentMailList As Model.Providers.MailList.DocumentMailList
+        Public Overrides ReadOnly Property DocumentMailList As Providers.MailList.DocumentMailList
             Get
                 ' The wsd alias picks the web-service DocumentMailList over the imported model
                 ' type.
@@ -730,7 +730,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property DocumentMailListPart As Model.Providers.MailList.DocumentMailListPart
+        Public Overrides ReadOnly Property DocumentMailListPart As Providers.MailList.DocumentMailListPart
             Get
                 ' The wsd alias picks the web-service DocumentMailListPart over the imported model
                 ' type.
@@ -739,21 +739,21 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property DtSearchNoiseList As Model.Providers.DtSearchNoiseList
+        Public Overrides ReadOnly Property DtSearchNoiseList As Providers.DtSearchNoiseList
             Get
                 If _DtSearchNoiseList Is Nothing Then _DtSearchNoiseList = New DtSearchNoiseList(Me)
                 Return _DtSearchNoiseList
             End Get
         End Property
 
-        Public Overrides ReadOnly Property DtSearchLog As Model.Providers.DtSearchLog
+        Public Overrides ReadOnly Property DtSearchLog As Providers.DtSearchLog
             Get
                 If _DtSearchLog Is Nothing Then _DtSearchLog = New DtSearchLog(Me)
                 Return _DtSearchLog
             End Get
         End Property
 
-        Public Overrides ReadOnly Property dtSearchHelper As Model.Providers.dtSearchHelper
+        Public Overrides ReadOnly Property dtSearchHelper As Providers.dtSearchHelper
             Get
                 ' The field is written _DtSearchHelper and the property dtSearchHelper. Case does
                 ' not matter in Visual Basic, so the cache works as for the other areas.
@@ -762,35 +762,35 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property CustomSendTo As Model.Providers.CustomSendTo
+        Public Overrides ReadOnly Property CustomSendTo As Providers.CustomSendTo
             Get
                 If _CustomSendTo Is Nothing Then _CustomSendTo = New CustomSendTo(Me)
                 Return _CustomSendTo
             End Get
         End Property
 
-        Public Overrides ReadOnly Property CustomTimePeriod As Model.Providers.CustomTimePeriod
+        Public Overrides ReadOnly Property CustomTimePeriod As Providers.CustomTimePeriod
             Get
                 If _CustomTimePeriod Is Nothing Then _CustomTimePeriod = New CustomTimePeriod(Me)
                 Return _CustomTimePeriod
             End Get
         End Property
 
-        Public Overrides ReadOnly Property AutomaticDiscardingCode As Model.Providers.AutomaticDiscardingCode
+        Public Overrides ReadOnly Property AutomaticDiscardingCode As Providers.AutomaticDiscardingCode
             Get
                 If _AutomaticDiscardingCode Is Nothing Then _AutomaticDiscardingCode = New AutomaticDiscardingCode(Me)
                 Return _AutomaticDiscardingCode
             End Get
         End Property
 
-        Public Overrides ReadOnly Property DBUpdateTrack As Model.Providers.DBUpdateTrack
+        Public Overrides ReadOnly Property DBUpdateTrack As Providers.DBUpdateTrack
             Get
                 If _DBUpdateTrack Is Nothing Then _DBUpdateTrack = New DBUpdateTrack(Me)
                 Return _DBUpdateTrack
             End Get
         End Property
 
-        Public Overrides ReadOnly Property MetaForms_Skin As Model.Providers.MetaFormSkin
+        Public Overrides ReadOnly Property MetaForms_Skin As Providers.MetaFormSkin
             Get
                 ' The property is MetaForms_Skin, but the cached object and its class are
                 ' MetaFormSkin.
@@ -799,7 +799,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property Workflow As Model.Providers.Webservice.Workflow
+        Public Overrides ReadOnly Property Workflow As Providers.Workflow
             Get
                 ' The workflow areas return types from Model.Providers.Webservice, so the base
                 ' declares them specifically for web-service providers.
@@ -808,42 +808,42 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property WorkflowVersion As Model.Providers.Webservice.WorkflowVersion
+        Public Overrides ReadOnly Property WorkflowVersion As Providers.WorkflowVersion
             Get
                 If _WorkflowVersion Is Nothing Then _WorkflowVersion = New Webservice.WorkflowVersion(Me)
                 Return _WorkflowVersion
             End Get
         End Property
 
-        Public Overrides ReadOnly Property WorkflowVersionMethod As Model.Providers.Webservice.WorkflowVersionMethod
+        Public Overrides ReadOnly Property WorkflowVersionMethod As Providers.WorkflowVersionMethod
             Get
                 If _WorkflowVersionMethod Is Nothing Then _WorkflowVersionMethod = New Webservice.WorkflowVersionMethod(Me)
                 Return _WorkflowVersionMethod
             End Get
         End Property
 
-        Public Overrides ReadOnly Property WorkflowVersionProperty As Model.Providers.Webservice.WorkflowVersionProperty
+        Public Overrides ReadOnly Property WorkflowVersionProperty As Providers.WorkflowVersionProperty
             Get
                 If _WorkflowVersionProperty Is Nothing Then _WorkflowVersionProperty = New Webservice.WorkflowVersionProperty(Me)
                 Return _WorkflowVersionProperty
             End Get
         End Property
 
-        Public Overrides ReadOnly Property WorkflowInstance As Model.Providers.Webservice.WorkflowInstance
+        Public Overrides ReadOnly Property WorkflowInstance As Providers.WorkflowInstance
             Get
                 If _WorkflowInstance Is Nothing Then _WorkflowInstance = New Webservice.WorkflowInstance(Me)
                 Return _WorkflowInstance
             End Get
         End Property
 
-        Public Overrides ReadOnly Property WorkflowInstanceNode As Model.Providers.Webservice.WorkflowInstanceNode
+        Public Overrides ReadOnly Property WorkflowInstanceNode As Providers.WorkflowInstanceNode
             Get
                 If _WorkflowInstanceNode Is Nothing Then _WorkflowInstanceNode = New Webservice.WorkflowInstanceNode(Me)
                 Return _WorkflowInstanceNode
             End Get
         End Property
 
-        Public Overrides ReadOnly Property WorkflowSendEvent As Model.Providers.Webservice.WorkflowSendEvent
+        Public Overrides ReadOnly Property WorkflowSendEvent As Providers.WorkflowSendEvent
             Get
                 If _WorkflowSendEvent Is Nothing Then _WorkflowSendEvent = New Webservice.WorkflowSendEvent(Me)
                 Return _WorkflowSendEvent
@@ -858,28 +858,28 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property SystemEvent As Model.Providers.Webservice.SystemEvent
+        Public Overrides ReadOnly Property SystemEvent As Providers.SystemEvent
             Get
                 If _SystemEvent Is Nothing Then _SystemEvent = New Webservice.SystemEvent(Me)
                 Return _SystemEvent
             End Get
         End Property
 
-        Public Overrides ReadOnly Property WorkflowSystemEvent As Model.Providers.Webservice.WorkflowSystemEvent
+        Public Overrides ReadOnly Property WorkflowSystemEvent As Providers.WorkflowSystemEvent
             Get
                 If _WorkflowSystemEvent Is Nothing Then _WorkflowSystemEvent = New Webservice.WorkflowSystemEvent(Me)
                 Return _WorkflowSystemEvent
             End Get
         End Property
 
-        Public Overrides ReadOnly Property DocumentShortCut As Model.Providers.DocumentShortCut
+        Public Overrides ReadOnly Property DocumentShortCut As Providers.DocumentShortCut
             Get
                 If _DocumentShortCut Is Nothing Then _DocumentShortCut = New DocumentShortCut(Me)
                 Return _DocumentShortCut
             End Get
         End Property
 
-        Public Overrides ReadOnly Property WorkflowTracking As Model.Providers.WorkflowTracking
+        Public Overrides ReadOnly Property WorkflowTracking As Providers.WorkflowTracking
             Get
                 ' This area takes its type from Model.Providers directly, not from the Webservice
                 ' model namespace like the other workflow areas.
@@ -888,14 +888,14 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property WorkflowAccess As Model.Providers.Webservice.WorkflowAccess
+        Public Overrides ReadOnly Property WorkflowAccess As Providers.WorkflowAccess
             Get
                 If _WorkflowAccess Is Nothing Then _WorkflowAccess = New Webservice.WorkflowAccess(Me)
                 Return _WorkflowAccess
             End Get
         End Property
 
-        Public Overrides ReadOnly Property WorkflowExternalSiteRelation As Model.Providers.Webservice.WorkflowExternalSiteRelation
+        Public Overrides ReadOnly Property WorkflowExternalSiteRelation As Providers.WorkflowExternalSiteRelation
             Get
                 ' This follows the same pattern, with the If split across two lines. The cache is
                 ' still filled only while the field is Nothing.
@@ -906,42 +906,42 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property WorkflowActivityLogEntry As Model.Providers.Webservice.WorkflowActivityLogEntry
+        Public Overrides ReadOnly Property WorkflowActivityLogEntry As Providers.WorkflowActivityLogEntry
             Get
                 If _WorkflowActivityLogEntry Is Nothing Then _WorkflowActivityLogEntry = New Webservice.WorkflowActivityLogEntry(Me)
                 Return _WorkflowActivityLogEntry
             End Get
         End Property
 
-        Public Overrides ReadOnly Property ZipCode As Model.Providers.AddressBook.ZipCode
+        Public Overrides ReadOnly Property ZipCode As Providers.AddressBook.ZipCode
             Get
                 If _ZipCode Is Nothing Then _ZipCode = New ZipCode(Me)
                 Return _ZipCode
             End Get
         End Property
 
-        Public Overrides ReadOnly Property ContactExclusion As Model.Providers.AddressBook.ContactExclusion
+        Public Overrides ReadOnly Property ContactExclusion As Providers.AddressBook.ContactExclusion
             Get
                 If _ContactExclusion Is Nothing Then _ContactExclusion = New ContactExclusion(Me)
                 Return _ContactExclusion
             End Get
         End Property
 
-        Public Overrides ReadOnly Property Icon As Model.Providers.Icon.Icon
+        Public Overrides ReadOnly Property Icon As Providers.Icon.Icon
             Get
                 If _Icon Is Nothing Then _Icon = New Icon(Me)
                 Return _Icon
             End Get
         End Property
 
-        Public Overrides ReadOnly Property IconFolder As Model.Providers.Icon.IconFolder
+        Public Overrides ReadOnly Property IconFolder As Providers.Icon.IconFolder
             Get
                 If _IconFolder Is Nothing Then _IconFolder = New IconFolder(Me)
                 Return _IconFolder
             End Get
         End Property
 
-        Public Overrides ReadOnly Property ExternalPublishSite As Model.Providers.ExternalPublish.ExternalPublishSite
+        Public Overrides ReadOnly Property ExternalPublishSite As Providers.ExternalPublish.ExternalPublishSite
             Get
                 ' Split over two lines and qualified so the web-service ExternalPublishSite is
                 ' built, not the imported ExternalPublish type.
@@ -952,7 +952,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property ExternalPublishNode As Model.Providers.ExternalPublish.ExternalPublishNode
+        Public Overrides ReadOnly Property ExternalPublishNode As Providers.ExternalPublish.ExternalPublishNode
             Get
                 ' The qualifier selects the web-service class over the imported
                 ' Model.Providers.ExternalPublish type.
@@ -963,7 +963,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property ExternalPublishedElement As Model.Providers.ExternalPublish.ExternalPublishedElement
+        Public Overrides ReadOnly Property ExternalPublishedElement As Providers.ExternalPublish.ExternalPublishedElement
             Get
                 ' The qualifier selects the web-service class over the imported
                 ' Model.Providers.ExternalPublish type.
@@ -974,7 +974,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property SearchQuery As Model.Providers.ExternalPublish.SearchQuery
+        Public Overrides ReadOnly Property SearchQuery As Providers.ExternalPublish.SearchQuery
             Get
                 ' SearchQuery lives in the ExternalPublish model namespace, so the Webservice
                 ' prefix picks this provider's class.
@@ -983,7 +983,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property FileReportObject As Model.Providers.DocumentsAndFiles.FileReportObject
+        Public Overrides ReadOnly Property FileReportObject As Providers.DocumentsAndFiles.FileReportObject
             Get
                 ' Model.Providers.DocumentsAndFiles is imported, so the alias decides which
                 ' FileReportObject is built.
@@ -992,7 +992,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property FileRolloutHistory As Model.Providers.DocumentsAndFiles.FileRolloutHistory
+        Public Overrides ReadOnly Property FileRolloutHistory As Providers.DocumentsAndFiles.FileRolloutHistory
             Get
                 ' Qualified through wsd, the same as FileReportObject.
                 If _FileRolloutHistory Is Nothing Then _FileRolloutHistory = New wsd.DocumentsAndFiles.FileRolloutHistory(Me)
@@ -1000,7 +1000,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property Shortcut As Model.Providers.Shortcut.Shortcut
+        Public Overrides ReadOnly Property Shortcut As Providers.Shortcut.Shortcut
             Get
                 ' The alias is needed because Model.Providers.Shortcut.Shortcut has the same
                 ' simple name.
@@ -1009,7 +1009,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property ContextMenu As Model.Providers.Menu.ContextMenu
+        Public Overrides ReadOnly Property ContextMenu As Providers.Menu.ContextMenu
             Get
                 ' The alias selects the web-service ContextMenu over the imported Menu type.
                 If _ContextMenu Is Nothing Then _ContextMenu = New wsd.Menu.ContextMenu(Me)
@@ -1017,7 +1017,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property Email As Model.Providers.Email.Email
+        Public Overrides ReadOnly Property Email As Providers.Email.Email
             Get
                 ' The alias builds the web-service Email rather than the model Email type.
                 If _Email Is Nothing Then _Email = New wsd.Email.Email(Me)
@@ -1025,7 +1025,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property EmailMessage As Model.Providers.Email.EmailMessage
+        Public Overrides ReadOnly Property EmailMessage As Providers.Email.EmailMessage
             Get
                 ' The alias builds the web-service EmailMessage rather than the model type.
                 If _EmailMessage Is Nothing Then _EmailMessage = New wsd.Email.EmailMessage(Me)
@@ -1033,7 +1033,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property CopyCutPasteCommand As Model.Providers.CopyCutPaste.Command
+        Public Overrides ReadOnly Property CopyCutPasteCommand As Providers.CopyCutPaste.Command
             Get
                 ' The alias picks the web-service Command. The return type sits in
                 ' Model.Providers.CopyCutPaste under the same name.
@@ -1042,7 +1042,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property CopyCutPasteObjectIdent As Model.Providers.CopyCutPaste.ObjectIdent
+        Public Overrides ReadOnly Property CopyCutPasteObjectIdent As Providers.CopyCutPaste.ObjectIdent
             Get
                 ' The class built here is CopyCutPasteObjectIdent, while the return type is named
                 ' ObjectIdent. A search for the return type's name will not find this class.

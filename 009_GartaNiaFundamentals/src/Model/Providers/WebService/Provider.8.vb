@@ -64,147 +64,147 @@ Namespace Model.Providers.WebService
 		''' Each helper here is created on first read, receives this provider, and is then reused
 		''' for the provider's lifetime.
 		''' </summary>
-		Public Overrides ReadOnly Property ReplacementRule As Model.Providers.ReplacementRule
+		Public Overrides ReadOnly Property ReplacementRule As Providers.ReplacementRule
 			Get
 				If _ReplacementRule Is Nothing Then _ReplacementRule = New ReplacementRule(Me)
 				Return _ReplacementRule
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property AgendaGeneratedDocument As Model.Providers.Agenda.AgendaGeneratedDocument
+		Public Overrides ReadOnly Property AgendaGeneratedDocument As Providers.Agenda.AgendaGeneratedDocument
 			Get
 				If _AgendaGeneratedDocument Is Nothing Then _AgendaGeneratedDocument = New Webservice.Agenda.AgendaGeneratedDocument(Me)
 				Return _AgendaGeneratedDocument
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property General As Model.Providers.General
+		Public Overrides ReadOnly Property General As Providers.General
 			Get
 				If _General Is Nothing Then _General = New Webservice.General(Me)
 				Return _General
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Currency As Model.Providers.Currency
+		Public Overrides ReadOnly Property Currency As Providers.Currency
 			Get
 				If _Currency Is Nothing Then _Currency = New Webservice.Currency(Me)
 				Return _Currency
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property CurrencyRate As Model.Providers.CurrencyRate
+		Public Overrides ReadOnly Property CurrencyRate As Providers.CurrencyRate
 			Get
 				If _CurrencyRate Is Nothing Then _CurrencyRate = New CurrencyRate(Me)
 				Return _CurrencyRate
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property AgendaAnnotatedDocument As Model.Providers.Agenda.AgendaAnnotatedDocument
+		Public Overrides ReadOnly Property AgendaAnnotatedDocument As Providers.Agenda.AgendaAnnotatedDocument
 			Get
 				If _AgendaAnnotatedDocument Is Nothing Then _AgendaAnnotatedDocument = New Webservice.Agenda.AgendaAnnotatedDocument(Me)
 				Return _AgendaAnnotatedDocument
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property AgendaNote As Model.Providers.Agenda.AgendaNote
+		Public Overrides ReadOnly Property AgendaNote As Providers.Agenda.AgendaNote
 			Get
 				If _AgendaNote Is Nothing Then _AgendaNote = New Webservice.Agenda.AgendaNote(Me)
 				Return _AgendaNote
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property FeatureTrack As Model.Providers.FeatureTrack
+		Public Overrides ReadOnly Property FeatureTrack As Providers.FeatureTrack
 			Get
 				If _FeatureTrack Is Nothing Then _FeatureTrack = New FeatureTrack(Me)
 				Return _FeatureTrack
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property ComposePdfOutputTab As Model.Providers.ComposePdfOutputTab
+		Public Overrides ReadOnly Property ComposePdfOutputTab As Providers.ComposePdfOutputTab
 			Get
 				If _ComposePdfOutputTab Is Nothing Then _ComposePdfOutputTab = New ComposePdfOutputTab(Me)
 				Return _ComposePdfOutputTab
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property ZipNode As Model.Providers.GeneralZIP.ZipNode
+		Public Overrides ReadOnly Property ZipNode As Providers.GeneralZIP.ZipNode
 			Get
 				If _ZipNode Is Nothing Then _ZipNode = New GeneralZIP.ZipNode(Me)
 				Return _ZipNode
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Envelope As Model.Providers.Signing.Envelope
+		Public Overrides ReadOnly Property Envelope As Providers.Signing.Envelope
 			Get
 				If _Envelope Is Nothing Then _Envelope = New Signing.Envelope(Me)
 				Return _Envelope
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property EnvelopeDocument As Model.Providers.Signing.EnvelopeDocument
+		Public Overrides ReadOnly Property EnvelopeDocument As Providers.Signing.EnvelopeDocument
 			Get
 				If _EnvelopeDocument Is Nothing Then _EnvelopeDocument = New Signing.EnvelopeDocument(Me)
 				Return _EnvelopeDocument
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property Signer As Model.Providers.Signing.Signer
+		Public Overrides ReadOnly Property Signer As Providers.Signing.Signer
 			Get
 				If _Signer Is Nothing Then _Signer = New Signing.Signer(Me)
 				Return _Signer
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property SignerRoleType As Model.Providers.Signing.SignerRoleType
+		Public Overrides ReadOnly Property SignerRoleType As Providers.Signing.SignerRoleType
 			Get
 				If _SignerRoleType Is Nothing Then _SignerRoleType = New Signing.SignerRoleType(Me)
 				Return _SignerRoleType
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property SignerRole As Model.Providers.Signing.SignerRole
+		Public Overrides ReadOnly Property SignerRole As Providers.Signing.SignerRole
 			Get
 				If _SignerRole Is Nothing Then _SignerRole = New Signing.SignerRole(Me)
 				Return _SignerRole
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property SigningMessage As Model.Providers.Signing.SigningMessage
+		Public Overrides ReadOnly Property SigningMessage As Providers.Signing.SigningMessage
 			Get
 				If _SigningMessage Is Nothing Then _SigningMessage = New Signing.SigningMessage(Me)
 				Return _SigningMessage
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property APIApplication As Model.Providers.API.APIApplication
+		Public Overrides ReadOnly Property APIApplication As Providers.API.APIApplication
 			Get
 				If _APIApplication Is Nothing Then _APIApplication = New API.APIApplication(Me)
 				Return _APIApplication
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property APIUser As Model.Providers.API.APIUser
+		Public Overrides ReadOnly Property APIUser As Providers.API.APIUser
 			Get
 				If _APIUser Is Nothing Then _APIUser = New API.APIUser(Me)
 				Return _APIUser
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property WebHook As Model.Providers.WebHook.WebHook
+		Public Overrides ReadOnly Property WebHook As Providers.WebHook.WebHook
 			Get
 				If _WebHook Is Nothing Then _WebHook = New WebHook.WebHook(Me)
 				Return _WebHook
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property WebHookEvent As Model.Providers.WebHook.WebHookEvent
+		Public Overrides ReadOnly Property WebHookEvent As Providers.WebHook.WebHookEvent
 			Get
 				If _WebHookEvent Is Nothing Then _WebHookEvent = New WebHook.WebHookEvent(Me)
 				Return _WebHookEvent
 			End Get
 		End Property
 
-		Public Overrides ReadOnly Property PublishedToOneDriveItem As Model.Providers.OneDrive.PublishedToOneDriveItem
+		Public Overrides ReadOnly Property PublishedToOneDriveItem As Providers.OneDrive.PublishedToOneDriveItem
 			Get
 				If _PublishedToOneDriveItem Is Nothing Then _PublishedToOneDriveItem = New OneDrive.PublishedToOneDriveItem(Me)
 				Return _PublishedToOneDriveItem

@@ -13,10 +13,6 @@ Namespace Model.Providers.WebService
         Public Const UNSUCCESSFULL_SAVE_ID As Integer = 0
         Public Const UNSUCCESSFULL_RETURN_RESULT = -1
         ''' <summary>
-        ''' 2 * 1024 * 1024 - 1 = 2,097,151, one below 2 MiB.
-        ''' </summary>
-        Public Const MAX_STRING_SIZE As Integer = 2 * 1024 * 1024 - 1
-        ''' <summary>
         ''' 100 * 1024 * 1024 = 104,857,600 bytes.
         ''' </summary>
         Public Const MAX_REQUEST_SIZE As Integer = 100 * 1024 * 1024 '100MB'
