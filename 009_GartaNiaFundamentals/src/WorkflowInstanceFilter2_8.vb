@@ -6,7 +6,7 @@ Imports GartaNia.Fundamentals.Model
 ''' </summary>
 Public Class WorkflowInstanceFilter2_8
     Inherits SerializableObject
-    Public Sub New(tableId As TableId, state As Workflow.WorkflowInstanceState, workflowId As Integer, startedCustomTimePeriod As CustomTimePeriod, completedCustomTimePeriod As Model.CustomTimePeriod)
+    Public Sub New(tableId As TableId, state As GartaNia.Fundamentals.Enums.Workflow.WorkflowInstanceState, workflowId As Integer, startedCustomTimePeriod As CustomTimePeriod, completedCustomTimePeriod As Model.CustomTimePeriod)
         Me.TableId = tableId
         Me.WorkflowInstanceState = state
         Me.WorkflowId = workflowId

@@ -240,9 +240,7 @@ Namespace DevComponents.DotNetBar
             Set(value As Boolean)
                 If _expanded = value Then Return
                 _expanded = value
-                For Each p In Controls.OfType(Of RibbonPanel)()
-                    p.Visible = value AndAlso _selected IsNot Nothing AndAlso _selected.Panel Is p
-                Next
+                SyncPanels()
             End Set
         End Property
 
@@ -289,14 +287,26 @@ Namespace DevComponents.DotNetBar
             For Each other In _items.OfType(Of RibbonTabItem)()
                 If other IsNot t AndAlso other.Checked Then other.Checked = False
             Next
-            For Each p In Controls.OfType(Of RibbonPanel)()
-                p.Visible = _expanded AndAlso (p Is t.Panel)
-            Next
-            If t.Panel IsNot Nothing Then
-                t.Panel.Dock = DockStyle.Fill
-                t.Panel.BringToFront()
-            End If
+            SyncPanels()
             RaiseEvent SelectedRibbonTabChanged(Me, EventArgs.Empty)
+        End Sub
+
+        ''' <summary>Shows the panel of the selected tab only (panels may be attached after the tabs).</summary>
+        Private Sub SyncPanels()
+            Dim sel = If(_selected Is Nothing, Nothing, _selected.Panel)
+            For Each p In Controls.OfType(Of RibbonPanel)()
+                Dim show = _expanded AndAlso p Is sel
+                If p.Visible <> show Then p.Visible = show
+            Next
+            If sel IsNot Nothing AndAlso sel.Dock <> DockStyle.Fill Then
+                sel.Dock = DockStyle.Fill
+                sel.BringToFront()
+            End If
+        End Sub
+
+        Protected Overrides Sub OnLayout(e As LayoutEventArgs)
+            SyncPanels()
+            MyBase.OnLayout(e)
         End Sub
 
         Public Sub RecalcLayout()

@@ -113,13 +113,36 @@ Namespace DevComponents.DotNetBar.Controls
         End Sub
     End Class
 
-    ''' <summary>A combo box that also shows the images of ComboItem entries.</summary>
+    ''' <summary>A combo box; when owner drawn it draws the image and text of ComboItem entries.</summary>
     Public Class ComboBoxEx
         Inherits ComboBox
 
         Public Property Style As eDotNetBarStyle
-        Public Property WatermarkText As String = ""
-        Public Property FocusCuesEnabled As Boolean = True
+
+        Protected Overrides Sub OnDrawItem(e As DrawItemEventArgs)
+            MyBase.OnDrawItem(e)
+            If e.Index < 0 OrElse e.Index >= Items.Count Then Return
+            e.DrawBackground()
+            Dim item = Items(e.Index)
+            Dim ci = TryCast(item, DevComponents.Editors.ComboItem)
+            Dim x = e.Bounds.X + 2
+            If ci IsNot Nothing AndAlso ci.Image IsNot Nothing Then
+                Dim h = Math.Min(e.Bounds.Height - 2, ci.Image.Height)
+                Dim w = CInt(ci.Image.Width * (h / CDbl(Math.Max(1, ci.Image.Height))))
+                e.Graphics.DrawImage(ci.Image, New Rectangle(x, e.Bounds.Y + (e.Bounds.Height - h) \ 2, w, h))
+                x += w + 3
+            End If
+            Dim font = Me.Font
+            If ci IsNot Nothing AndAlso ci.FontSize > 0 Then font = New Font(Me.Font.FontFamily, ci.FontSize)
+            TextRenderer.DrawText(e.Graphics, GetItemText(item), font, New Rectangle(x, e.Bounds.Y, e.Bounds.Right - x, e.Bounds.Height), e.ForeColor, TextFormatFlags.VerticalCenter Or TextFormatFlags.Left)
+            e.DrawFocusRectangle()
+        End Sub
+
+        Protected Overrides Sub OnSelectedIndexChanged(e As EventArgs)
+            MyBase.OnSelectedIndexChanged(e)
+            Dim ci = TryCast(SelectedItem, DevComponents.Editors.ComboItem)
+            If ci IsNot Nothing Then ci.RaiseClick()
+        End Sub
     End Class
 
     ''' <summary>A panel with a title; the title is the Text, shown by a GroupBox frame.</summary>

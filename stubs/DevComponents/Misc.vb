@@ -253,32 +253,12 @@ Namespace DevComponents.DotNetBar
 
     ''' <summary>What a SuperTooltip shows for a control.</summary>
     Public Class SuperTooltipInfo
-        Public Sub New()
-        End Sub
-
-        Public Sub New(headerText As String, footerText As String, bodyText As String, bodyImage As Image, footerImage As Image, color As eTooltipColor)
-            Me.HeaderText = headerText
-            Me.FooterText = footerText
-            Me.BodyText = bodyText
-            Me.BodyImage = bodyImage
-            Me.FooterImage = footerImage
-            Me.Color = color
-        End Sub
-
         Public Property HeaderText As String = ""
-        Public Property FooterText As String = ""
         Public Property BodyText As String = ""
         Public Property BodyImage As Image
+        Public Property FooterText As String = ""
         Public Property FooterVisible As Boolean = True
-        Public Property Color As eTooltipColor
     End Class
-
-    Public Enum eTooltipColor
-        [Default]
-        Blue
-        Gray
-        Yellow
-    End Enum
 
     ''' <summary>Event data sent before a tooltip shows.</summary>
     Public Class SuperTooltipEventArgs
@@ -334,7 +314,7 @@ Namespace DevComponents.DotNetBar
             Dim parts As New List(Of String)
             If info.HeaderText <> "" Then parts.Add(info.HeaderText)
             If info.BodyText <> "" Then parts.Add(info.BodyText)
-            If info.FooterVisible AndAlso info.FooterText <> "" Then parts.Add(info.FooterText)
+            If info.FooterVisible AndAlso Not String.IsNullOrEmpty(info.FooterText) Then parts.Add(info.FooterText)
             Return String.Join(Environment.NewLine, parts)
         End Function
 

@@ -76,14 +76,41 @@ Namespace DevComponents.DotNetBar
             End Set
         End Property
 
+        Private _pendingIndex As Integer = -1
+
         Public Property SelectedTabIndex As Integer
             Get
                 Return If(_selected Is Nothing, -1, _tabs.IndexOf(_selected))
             End Get
             Set(value As Integer)
-                If value >= 0 AndAlso value < _tabs.Count Then SelectTab(_tabs(value), eEventSource.Code)
+                If value >= 0 AndAlso value < _tabs.Count Then
+                    SelectTab(_tabs(value), eEventSource.Code)
+                Else
+                    _pendingIndex = value
+                End If
             End Set
         End Property
+
+        ''' <summary>Shows the panel of the selected tab only (panels may be attached after the tabs).</summary>
+        Private Sub SyncPanels()
+            If _selected Is Nothing Then Return
+            For Each t In _tabs
+                Dim p = PanelOf(t)
+                If p Is Nothing Then Continue For
+                If p.Parent Is Nothing Then Controls.Add(p)
+                Dim show = t Is _selected
+                If p.Visible <> show Then p.Visible = show
+                If show AndAlso p.Dock <> DockStyle.Fill Then
+                    p.Dock = DockStyle.Fill
+                    p.BringToFront()
+                End If
+            Next
+        End Sub
+
+        Protected Overrides Sub OnLayout(e As LayoutEventArgs)
+            SyncPanels()
+            MyBase.OnLayout(e)
+        End Sub
 
         Protected Sub SelectTab(tab As T, source As eEventSource)
             If tab Is Nothing OrElse tab Is _selected Then Return
@@ -112,7 +139,11 @@ Namespace DevComponents.DotNetBar
                 If p IsNot Nothing AndAlso p.Parent Is Nothing Then Controls.Add(p)
             Next
             ItemHost.Fill(_strip, ToItems())
-            If _selected Is Nothing OrElse Not _tabs.Contains(_selected) Then
+            If _pendingIndex >= 0 AndAlso _pendingIndex < _tabs.Count Then
+                Dim pending = _tabs(_pendingIndex)
+                _pendingIndex = -1
+                SelectTab(pending, eEventSource.Code)
+            ElseIf _selected Is Nothing OrElse Not _tabs.Contains(_selected) Then
                 _selected = Nothing
                 Dim first = _tabs.FirstOrDefault(Function(t) t.Visible)
                 If first IsNot Nothing Then SelectTab(first, eEventSource.Code)
@@ -452,14 +483,26 @@ Namespace DevComponents.DotNetBar
             For Each other In Items.OfType(Of ButtonItem)()
                 If other IsNot b Then other.Checked = False
             Next
+            SyncPanels()
+            TitlePanel.Text = b.Text
+        End Sub
+
+        ''' <summary>Shows the panel of the checked button only (panels may name their button later).</summary>
+        Private Sub SyncPanels()
+            If _checked Is Nothing Then Return
             For Each p In Controls.OfType(Of NavigationPanePanel)()
-                p.Visible = (p.ParentItem Is b)
-                If p.Visible Then
+                Dim show = p.ParentItem Is _checked
+                If p.Visible <> show Then p.Visible = show
+                If show AndAlso p.Dock <> DockStyle.Fill Then
                     p.Dock = DockStyle.Fill
                     p.BringToFront()
                 End If
             Next
-            TitlePanel.Text = b.Text
+        End Sub
+
+        Protected Overrides Sub OnLayout(e As LayoutEventArgs)
+            SyncPanels()
+            MyBase.OnLayout(e)
         End Sub
 
         Protected Overrides Sub OnControlAdded(e As ControlEventArgs)

@@ -398,16 +398,34 @@ Namespace Microsoft.Office.Interop.Outlook
             End Get
         End Property
 
-        ''' <summary>No Word editor here: the item is edited as plain text.</summary>
+        Private _WordEditor As Word.Document
+
+        ''' <summary>Items are edited in a Word document, as in Outlook.</summary>
         Public ReadOnly Property IsWordMail As Boolean
             Get
-                Return False
+                Return TypeOf CurrentItem Is OutlookItemBase
             End Get
         End Property
 
+        ''' <summary>
+        ''' The Word document that edits the item's body: it starts with the body's text, and every
+        ''' change to it is written back to Body (and to HTMLBody when the item has one).
+        ''' </summary>
         Public ReadOnly Property WordEditor As Object
             Get
-                Return Nothing
+                If _WordEditor Is Nothing AndAlso TypeOf CurrentItem Is OutlookItemBase Then
+                    Dim item = CType(CurrentItem, OutlookItemBase)
+                    Dim doc = New Word.Application().Documents.Add()
+                    doc.TextValue = If(item.Body, String.Empty)
+                    doc.TextChangedCallback = Sub(text)
+                                                  item.Body = text
+                                                  If Not String.IsNullOrEmpty(item.HTMLBody) Then
+                                                      item.HTMLBody = "<html><body>" & Net.WebUtility.HtmlEncode(text).Replace(vbCr, "<br>") & "</body></html>"
+                                                  End If
+                                              End Sub
+                    _WordEditor = doc
+                End If
+                Return _WordEditor
             End Get
         End Property
 

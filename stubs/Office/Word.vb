@@ -42,7 +42,9 @@ Namespace Microsoft.Office.Interop.Word
         Private ReadOnly _Documents As Documents
         Private ReadOnly _Selection As Selection
         Friend ActiveDocumentField As Document
-        Friend Clipboard As String = String.Empty
+
+        ''' <summary>What Copy put on the clipboard (shared by all the Word applications, like the system's).</summary>
+        Friend Shared Clipboard As String = String.Empty
 
         Public Sub New()
             _Documents = New Documents(Me)
@@ -302,8 +304,12 @@ Namespace Microsoft.Office.Interop.Word
             End Get
         End Property
 
+        ''' <summary>Told the new text on every change (an Outlook item edited in this document).</summary>
+        Friend TextChangedCallback As Action(Of String)
+
         Friend Sub Changed()
             Me.Saved = False
+            If TextChangedCallback IsNot Nothing Then TextChangedCallback(TextValue)
         End Sub
 
         Public Sub Activate()
@@ -394,12 +400,12 @@ Namespace Microsoft.Office.Interop.Word
 
         ''' <summary>Puts the text of the range on the application's clipboard.</summary>
         Public Sub Copy()
-            Doc.App.Clipboard = Me.Text
+            _Application.Clipboard = Me.Text
         End Sub
 
         ''' <summary>Replaces the range by the application's clipboard.</summary>
         Public Sub Paste()
-            Me.Text = Doc.App.Clipboard
+            Me.Text = _Application.Clipboard
         End Sub
 
         ''' <summary>Inserts the text of a file at the range.</summary>

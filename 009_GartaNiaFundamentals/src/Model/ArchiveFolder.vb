@@ -98,14 +98,14 @@ Public Class ArchiveFolder
     ''' <summary>
     ''' Both attributes are always written, even when zero.
     ''' </summary>
-    Public Overrides Function ToXml(ByVal parentElement As Xml.XmlElement) As Xml.XmlElement
-        Dim element As Xml.XmlElement = MyBase.ToXml(parentElement)
+    Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+        Dim element As System.Xml.XmlElement = MyBase.ToXml(parentElement)
         Me.SetAttribute(element, "folderType", CInt(Me.FolderType))
         Me.SetAttribute(element, "documentCount", Me.DocumentCount)
         Return element
     End Function
 
-    Public Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As ArchiveFolder
+    Public Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As ArchiveFolder
 
         If currentElement.Name <> GetType(ArchiveFolder).Name Then
             Throw New ArgumentException(String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.",
@@ -295,8 +295,8 @@ Public Class AutomaticDiscardingArchiveFolder
     ''' Counts of zero or below are left out. FromXml defaults a missing count to 0, so a negative
     ''' count reads back as 0.
     ''' </summary>
-    Public Overrides Function ToXml(ByVal parentElement As Xml.XmlElement) As Xml.XmlElement
-        Dim element As Xml.XmlElement = MyBase.ToXml(parentElement)
+    Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+        Dim element As System.Xml.XmlElement = MyBase.ToXml(parentElement)
         Me.SetAttribute(element, "folderType", CInt(Me.FolderType))
         If Me.FileCount > 0 Then
             Me.SetAttribute(element, "fileCount", Me.FileCount)
@@ -310,7 +310,7 @@ Public Class AutomaticDiscardingArchiveFolder
         Return element
     End Function
 
-    Public Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As AutomaticDiscardingArchiveFolder
+    Public Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As AutomaticDiscardingArchiveFolder
 
         If currentElement.Name <> GetType(AutomaticDiscardingArchiveFolder).Name Then
             Throw New ArgumentException(String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.",

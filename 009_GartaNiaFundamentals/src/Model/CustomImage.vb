@@ -90,7 +90,7 @@ Public Class CustomImage
 
 #Region "FromXml"
 
-    Public Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As CustomImage
+    Public Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As CustomImage
         If provider Is Nothing Then Throw New ArgumentNullException("provider")
         Dim result As CustomImage = Nothing
         If currentElement.Name <> GetType(CustomImage).Name Then
@@ -121,7 +121,7 @@ Public Class CustomImage
     ''' <param name="name"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Shared Function FromXml(provider As Provider, parentElement As Xml.XmlElement, name As String) As CustomImage
+    Public Shared Function FromXml(provider As Provider, parentElement As System.Xml.XmlElement, name As String) As CustomImage
         ' Finds the first direct child with the given name that has children, then parses that
         ' child's first node as the CustomImage element. The first node must be an element, or
         ' DirectCast throws. Returns Nothing when there is no match.
@@ -129,9 +129,9 @@ Public Class CustomImage
         If parentElement.HasChildNodes Then
             For Each item As Xml.XmlNode In parentElement.ChildNodes
                 If item.Name = name Then
-                    Dim itemElement = TryCast(item, Xml.XmlElement)
+                    Dim itemElement = TryCast(item, System.Xml.XmlElement)
                     If itemElement IsNot Nothing AndAlso itemElement.HasChildNodes Then
-                        Result = CustomImage.FromXml(provider, DirectCast(itemElement.FirstChild, Xml.XmlElement))
+                        Result = CustomImage.FromXml(provider, DirectCast(itemElement.FirstChild, System.Xml.XmlElement))
                         Exit For
                     End If
                 End If
@@ -144,7 +144,7 @@ Public Class CustomImage
 
 #Region "Get custom xml"
 
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
         Dim el = MyBase.ToXml(parentElement)
         SetAttribute(el, "CustomImageId", CustomImageId)
         ' Reading ImageByteArray here encodes the Image when only that form is set. The attribute

@@ -248,7 +248,7 @@ Public Class CustomSendTo
     ''' The attribute names here must match those FromXml reads. The type is written as its integer
     ''' value.
     ''' </summary>
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
         Dim el = MyBase.ToXml(parentElement)
         SetAttribute(el, "id", CustomSendToId)
         SetAttribute(el, "type", CInt(Type))
@@ -267,7 +267,7 @@ Public Class CustomSendTo
     ''' The element name must equal the class name, or an ArgumentException is thrown. A missing
     ''' userNames or userGroups attribute ends up as an empty string through the setters.
     ''' </summary>
-    Public Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As CustomSendTo
+    Public Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As CustomSendTo
         If currentElement.Name <> GetType(CustomSendTo).Name Then
             Throw New ArgumentException(String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", GetType(CustomSendTo).Name, currentElement.Name))
         Else

@@ -215,13 +215,13 @@ Namespace Model
             doc.LoadXml(document.CustomData)
             ' The element is looked up only as a direct child of the root; one nested deeper is
             ' not found, and a new one is appended.
-            Dim conversationsNode As Xml.XmlElement = TryCast(doc.DocumentElement.SelectSingleNode("conversation"), Xml.XmlElement)
+            Dim conversationsNode As System.Xml.XmlElement = TryCast(doc.DocumentElement.SelectSingleNode("conversation"), System.Xml.XmlElement)
             If conversationsNode Is Nothing Then
                 Dim convNode As Xml.XmlNode = doc.CreateNode(Xml.XmlNodeType.Element, "conversation", Nothing)
                 doc.DocumentElement.AppendChild(convNode)
                 ' The node is selected again after appending so that the same XmlElement typed
                 ' reference is used on both paths.
-                conversationsNode = TryCast(doc.DocumentElement.SelectSingleNode("conversation"), Xml.XmlElement)
+                conversationsNode = TryCast(doc.DocumentElement.SelectSingleNode("conversation"), System.Xml.XmlElement)
             End If
 
             If conversationsNode IsNot Nothing Then
@@ -231,8 +231,8 @@ Namespace Model
                         ' The inner text is a second XML document of the form object, then list
                         ' element, then one child per chat.
                         doc2.LoadXml(conversationsNode.InnerText)
-                        Dim objectRoot As Xml.XmlElement = TryCast(doc2.SelectSingleNode("/object/*"), Xml.XmlElement)
-                        For Each elementNode As Xml.XmlElement In objectRoot.ChildNodes
+                        Dim objectRoot As System.Xml.XmlElement = TryCast(doc2.SelectSingleNode("/object/*"), System.Xml.XmlElement)
+                        For Each elementNode As System.Xml.XmlElement In objectRoot.ChildNodes
                             conversations.Add(Notification.Conversation.FromXml(provider, elementNode))
                         Next
                     End If

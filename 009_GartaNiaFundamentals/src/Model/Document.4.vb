@@ -25,7 +25,7 @@ Partial Public Class Document
 
                     ' A child whose name matches but which is not an element is skipped, and the
                     ' search continues with the next sibling.
-                    Dim currentElement As System.Xml.XmlElement = TryCast(item, Xml.XmlElement)
+                    Dim currentElement As System.Xml.XmlElement = TryCast(item, System.Xml.XmlElement)
 
                     If currentElement IsNot Nothing Then
                         ' An attribute guarded by a presence check leaves the value set by this
@@ -602,7 +602,7 @@ Partial Public Class Document
     End Function
 
     ' added UploadPath (in user friendly conventions so it is not needed for FromXml)
-    Public Shared Function FromUserFriendlyXml(provider As GartaNia.Fundamentals.Model.Provider, currentElement As Xml.XmlElement, version As String) As Document
+    Public Shared Function FromUserFriendlyXml(provider As GartaNia.Fundamentals.Model.Provider, currentElement As System.Xml.XmlElement, version As String) As Document
 
         ' Only "1.0" is recognised. Any other string reaches Case Else and throws
         ' NotImplementedException naming the type and the version. That includes Nothing, which VB
@@ -617,7 +617,7 @@ Partial Public Class Document
 
     End Function
 
-    Protected Shared Function FromUserFriendlyXmlVersion1_0(provider As GartaNia.Fundamentals.Model.Provider, currentElement As Xml.XmlElement) As Document
+    Protected Shared Function FromUserFriendlyXmlVersion1_0(provider As GartaNia.Fundamentals.Model.Provider, currentElement As System.Xml.XmlElement) As Document
         ' currentElement is passed directly to the two-argument FromXml, rather than being
         ' searched by child name as in the three-argument overload above.
         Dim result = FromXml(provider, currentElement)

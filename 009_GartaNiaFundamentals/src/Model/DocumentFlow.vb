@@ -440,8 +440,8 @@ Public Class DocumentFlow
     End Function
 
 #Region "XML"
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-        Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+        Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
         SetAttribute(currentElement, "documentFlowId", DocumentFlowId)
         SetAttribute(currentElement, "documentFlowTypeId", DocumentFlowTypeId)
@@ -470,7 +470,7 @@ Public Class DocumentFlow
         Return currentElement
     End Function
 
-    Public Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As DocumentFlow
+    Public Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As DocumentFlow
         Dim tagName As String = GetType(DocumentFlow).Name
         ' The element name must equal the class name, i.e. "DocumentFlow".
         If currentElement.Name <> tagName Then Throw New ArgumentException(String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", tagName, currentElement.Name))

@@ -387,8 +387,8 @@ Public Class DocumentFlowAction
     ''' are written as their integer values, so renumbering either enum changes the meaning of XML
     ''' already stored.
     ''' </summary>
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-        Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+        Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
         SetAttribute(currentElement, "documentFlowActionId", DocumentFlowActionId)
         SetAttribute(currentElement, "assignedToUserId", AssignedToUserId)
@@ -424,7 +424,7 @@ Public Class DocumentFlowAction
     ''' not this one. The element name must equal the class name "DocumentFlowAction", or an
     ''' ArgumentException is thrown.
     ''' </summary>
-    Public Shared Shadows Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As DocumentFlowAction
+    Public Shared Shadows Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As DocumentFlowAction
         If currentElement.Name <> GetType(DocumentFlowAction).Name Then
             Throw New ArgumentException(String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", (GetType(DocumentFlowAction).Name), currentElement.Name))
         End If

@@ -76,7 +76,7 @@ Public Class DocumentFlowDisplayStatusItem
     ''' <param name="provider">
     ''' Accessor to GartaNia object data (GartaNia database, in our case).
     ''' </param>
-    Public Shared Shadows Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As DocumentFlowDisplayStatusItem
+    Public Shared Shadows Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As DocumentFlowDisplayStatusItem
         If currentElement.Name <> GetType(DocumentFlowDisplayStatusItem).Name Then
             Throw New ArgumentException(String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", (GetType(DocumentFlowDisplayStatusItem).Name), currentElement.Name))
         End If

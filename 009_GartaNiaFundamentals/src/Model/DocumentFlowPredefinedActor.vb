@@ -259,8 +259,8 @@ Public Class DocumentFlowPredefinedActor
     ''' read back by FromXml has AccessRelation Internal and resolves its name through the lookup on
     ''' first read.
     ''' </summary>
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-        Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+        Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
         SetAttribute(currentElement, "predefinedActorId", PredefinedActorId)
         SetAttribute(currentElement, "documentFlowTypeId", DocumentFlowTypeId)
@@ -274,7 +274,7 @@ Public Class DocumentFlowPredefinedActor
     ''' <param name="provider">
     ''' Accessor to GartaNia object data (GartaNia database, in our case).
     ''' </param>
-    Public Shared Shadows Function FromXml(provider As Provider, ByVal currentElement As Xml.XmlElement) As DocumentFlowPredefinedActor
+    Public Shared Shadows Function FromXml(provider As Provider, ByVal currentElement As System.Xml.XmlElement) As DocumentFlowPredefinedActor
         ' Shadows the base method, as in the other classes; the element name must equal
         ' "DocumentFlowPredefinedActor".
         If currentElement.Name <> GetType(DocumentFlowPredefinedActor).Name Then

@@ -106,8 +106,8 @@ Namespace Model
         Friend Sub New(provider As Provider)
             MyBase.New(provider)
         End Sub
-        Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-            Dim el As Xml.XmlElement = MyBase.ToXml(parentElement)
+        Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+            Dim el As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
             SetAttribute(el, "responseId", ResponseId)
             SetAttribute(el, "documentFlowTypeId", DocumentFlowTypeId)
@@ -123,7 +123,7 @@ Namespace Model
             Return el
         End Function
 
-        Public Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As DocumentFlowResponseType
+        Public Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As DocumentFlowResponseType
             ' The tag must equal the class name, so renaming the class breaks reading XML written
             ' before.
             If currentElement.Name <> GetType(DocumentFlowResponseType).Name Then

@@ -123,7 +123,7 @@ Namespace Model
     Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
       ' Enums are written as their integer values, so renumbering NodeType or ShortCutType changes
       ' the meaning of XML already stored.
-      Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+      Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
       SetAttribute(currentElement, "shortCutId", Me.ShortCutId)
       SetAttribute(currentElement, "nodeId", Me.NodeId)
       SetAttribute(currentElement, "nodeType", CInt(Me.NodeType))

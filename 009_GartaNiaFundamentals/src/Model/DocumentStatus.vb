@@ -402,7 +402,7 @@ Namespace Model
     ''' <param name="parentElement">The XmlElement to which this objects should be appended</param>
     ''' <returns>The XmlElement which represents the current object</returns>
     Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
-      Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+      Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
       ' Only id, status, sort and nativeStatus are written. Links and Title are not, so a restored
       ' status reloads its links from the provider on first access.
       SetAttribute(currentElement, "documentStatusId", Me.DocumentStatusId)
@@ -417,8 +417,8 @@ Namespace Model
     ''' This overload builds the element under the given name without the base ToXml. It is read
     ''' back by the FromXml overload that takes a name.
     ''' </summary>
-    Public Overloads Sub ToXml(parentElement As Xml.XmlElement, name As String)
-      Dim currentElement As Xml.XmlElement = parentElement.OwnerDocument.CreateElement(name)
+    Public Overloads Sub ToXml(parentElement As System.Xml.XmlElement, name As String)
+      Dim currentElement As System.Xml.XmlElement = parentElement.OwnerDocument.CreateElement(name)
       SetAttribute(currentElement, "documentStatusId", Me.DocumentStatusId)
       SetAttribute(currentElement, "status", Me.Status)
       SetAttribute(currentElement, "sort", Me.Sort)
@@ -452,13 +452,13 @@ Namespace Model
       Return restoredStatus
     End Function
 
-    Public Overloads Shared Function FromXml(provider As Provider, parentElement As Xml.XmlElement, name As String) As DocumentStatus
+    Public Overloads Shared Function FromXml(provider As Provider, parentElement As System.Xml.XmlElement, name As String) As DocumentStatus
       ' Returns the first child element with the name. Nodes that are not elements are skipped,
       ' and Nothing comes back when none match.
       If parentElement.HasChildNodes Then
         For Each node As Xml.XmlNode In parentElement.ChildNodes
           If node.Name = name Then
-            Dim currentElement As Xml.XmlElement = TryCast(node, Xml.XmlElement)
+            Dim currentElement As System.Xml.XmlElement = TryCast(node, System.Xml.XmlElement)
             If currentElement IsNot Nothing Then
               Dim restoredStatus As New DocumentStatus(provider)
               restoredStatus.DocumentStatusId = SerializableObject.GetInteger(currentElement, "documentStatusId")
@@ -486,7 +486,7 @@ Namespace Model
       End Select
     End Function
 
-    Protected Overloads Shared Function FromUserFriendlyXmlVersion1_0(provider As Provider, currentElement As Xml.XmlElement) As DocumentStatus
+    Protected Overloads Shared Function FromUserFriendlyXmlVersion1_0(provider As Provider, currentElement As System.Xml.XmlElement) As DocumentStatus
       Return DocumentStatus.FromXml(provider, currentElement)
     End Function
   End Class

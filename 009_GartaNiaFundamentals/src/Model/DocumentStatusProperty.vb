@@ -41,8 +41,8 @@ Namespace Model
 			Return provider.DocumentStatusProperty.LoadById(CInt(documentStatusPropertyId))
 		End Function
 
-		Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-			Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+		Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+			Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
 			SetAttribute(currentElement, "documentStatusPropertyId", DocumentStatusPropertyId)
 			SetAttribute(currentElement, "documentStatusPropertyName", DocumentStatusPropertyName)
@@ -56,8 +56,8 @@ Namespace Model
 		''' and without the base element. The FromXml overload that takes a name reads this form
 		''' back.
 		''' </summary>
-		Public Overloads Sub ToXml(parentElement As Xml.XmlElement, name As String)
-			Dim currentElement As Xml.XmlElement
+		Public Overloads Sub ToXml(parentElement As System.Xml.XmlElement, name As String)
+			Dim currentElement As System.Xml.XmlElement
 
 			currentElement = parentElement.OwnerDocument.CreateElement(name)
 
@@ -72,7 +72,7 @@ Namespace Model
 		''' Only an element whose name equals the class name is accepted. Any other tag throws
 		''' ArgumentException before any attribute is read.
 		''' </summary>
-		Public Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As DocumentStatusProperty
+		Public Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As DocumentStatusProperty
 			If currentElement.Name <> GetType(DocumentStatusProperty).Name Then
 				Throw New ArgumentException(String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", GetType(DocumentStatusProperty).Name, currentElement.Name))
 			End If
@@ -91,14 +91,14 @@ Namespace Model
 		''' Returns Nothing when the parent has no children or none matches, so callers must handle
 		''' Nothing.
 		''' </summary>
-		Public Shared Function FromXml(provider As Provider, parentElement As Xml.XmlElement, name As String) As DocumentStatusProperty
+		Public Shared Function FromXml(provider As Provider, parentElement As System.Xml.XmlElement, name As String) As DocumentStatusProperty
 			If parentElement.HasChildNodes Then
 				For Each currentNode As Xml.XmlNode In parentElement.ChildNodes
 					If TypeOf currentNode Is System.Xml.XmlElement Then
 						If currentNode.Name = name Then
-							Dim currentElement As Xml.XmlElement
+							Dim currentElement As System.Xml.XmlElement
 
-							currentElement = TryCast(currentNode, Xml.XmlElement)
+							currentElement = TryCast(currentNode, System.Xml.XmlElement)
 
 							Dim documentStatusProperty As New DocumentStatusProperty(provider) With {
 								.DocumentStatusPropertyId = GetInteger(currentElement, "documentStatusPropertyId"),

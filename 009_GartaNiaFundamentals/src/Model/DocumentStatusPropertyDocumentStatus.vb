@@ -24,8 +24,8 @@ Namespace Model
 		Public Property DocumentStatus As DocumentStatus
 		Public Property DocumentStatusProperty As DocumentStatusProperty
 
-		Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-			Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+		Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+			Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
 			' Either side may be Nothing. A missing side is left out of the XML, and FromXml then
 			' gets Nothing back for the property part.
@@ -39,7 +39,7 @@ Namespace Model
 		''' The children are found by the names "documentStatus" and "documentStatusProperty". These
 		''' must stay equal to the names ToXml writes.
 		''' </summary>
-		Public Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As DocumentStatusPropertyDocumentStatus
+		Public Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As DocumentStatusPropertyDocumentStatus
 			If provider Is Nothing Then Throw New ArgumentNullException(NameOf(provider))
 
 			If currentElement.Name <> GetType(DocumentStatusPropertyDocumentStatus).Name Then

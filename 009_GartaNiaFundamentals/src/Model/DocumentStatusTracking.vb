@@ -46,8 +46,8 @@ Namespace Model
 			Return provider.DocumentStatusTracking.LoadByDocumentId(documentId)
 		End Function
 
-		Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-			Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+		Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+			Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
 			SetAttribute(currentElement, "documentId", DocumentId)
 			SetAttribute(currentElement, "statusId", StatusId)
@@ -60,7 +60,7 @@ Namespace Model
 			Return currentElement
 		End Function
 
-		Public Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As DocumentStatusTracking
+		Public Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As DocumentStatusTracking
 			If currentElement.Name <> GetType(DocumentStatusTracking).Name Then
 				Throw New ArgumentException(String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", GetType(DocumentStatusTracking).Name, currentElement.Name))
 			End If

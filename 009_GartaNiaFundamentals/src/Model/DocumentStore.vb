@@ -316,8 +316,8 @@ Namespace Model
 
 #Region " XML "
 
-		Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-			Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+		Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+			Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
 			SetAttribute(currentElement, "alias", [Alias])
 			SetAttribute(currentElement, "domain", Domain)
@@ -335,7 +335,7 @@ Namespace Model
 			Return currentElement
 		End Function
 
-		Public Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As DocumentStore
+		Public Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As DocumentStore
 			If currentElement.Name <> GetType(DocumentStore).Name Then
 				Throw New ArgumentException(String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", GetType(DocumentStore).Name, currentElement.Name))
 			End If
@@ -424,7 +424,7 @@ Namespace Model
 					Dim listOfError As Xml.XmlNodeList = xmlDoc.GetElementsByTagName("errorEntry")
 
 					If listOfError IsNot Nothing Then
-						For Each node As Xml.XmlElement In listOfError
+						For Each node As System.Xml.XmlElement In listOfError
 							errorList.Add(node.Attributes("errorMsg").Value)
 						Next
 					End If

@@ -384,7 +384,7 @@ Namespace Model
         End Sub
 
         'creating xml
-        Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
+        Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
 
             Dim currentElement = MyBase.ToXml(parentElement)
 
@@ -428,12 +428,12 @@ Namespace Model
 
         End Function
 
-        Protected Overrides Function ToUserFriendlyXmlVersion1_0(parentElement As Xml.XmlElement) As Xml.XmlElement
+        Protected Overrides Function ToUserFriendlyXmlVersion1_0(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
             ' The user-friendly 1.0 form is the same as ToXml, so FromXml reads both.
             Return ToXml(parentElement)
         End Function
 
-        Public Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As DocumentType
+        Public Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As DocumentType
 
             ' The element name must be exactly "DocumentType", the class name. Renaming the class
             ' breaks reading XML written before the rename.
@@ -481,7 +481,7 @@ Namespace Model
 
         End Function
 
-        Public Shared Function FromUserFriendlyXml(provider As Provider, currentElement As Xml.XmlElement, version As String) As DocumentType
+        Public Shared Function FromUserFriendlyXml(provider As Provider, currentElement As System.Xml.XmlElement, version As String) As DocumentType
             ' Only version "1.0" is understood. Any other version string throws
             ' NotImplementedException.
             Select Case version
@@ -495,7 +495,7 @@ Namespace Model
         End Function
 
 
-        Protected Shared Function FromUserFriendlyXmlVersion1_0(provider As Provider, currentElement As Xml.XmlElement) As DocumentType
+        Protected Shared Function FromUserFriendlyXmlVersion1_0(provider As Provider, currentElement As System.Xml.XmlElement) As DocumentType
             Return DocumentType.FromXml(provider, currentElement)
         End Function
     End Class

@@ -532,8 +532,8 @@ Namespace Model
 
 #Region " XML "
 
-        Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-            Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+        Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+            Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
             SetAttributesToElement(currentElement)
             Return currentElement
         End Function
@@ -543,13 +543,13 @@ Namespace Model
         ''' FileStatusPropertyFileStatus uses it to nest the status. FileStatusProperties are never
         ''' written.
         ''' </summary>
-        Public Overloads Sub ToXml(parentElement As Xml.XmlElement, name As String)
-            Dim currentElement As Xml.XmlElement = parentElement.OwnerDocument.CreateElement(name)
+        Public Overloads Sub ToXml(parentElement As System.Xml.XmlElement, name As String)
+            Dim currentElement As System.Xml.XmlElement = parentElement.OwnerDocument.CreateElement(name)
             SetAttributesToElement(currentElement)
             parentElement.AppendChild(currentElement)
         End Sub
 
-        Private Overloads Sub SetAttributesToElement(ByRef currentElement As Xml.XmlElement)
+        Private Overloads Sub SetAttributesToElement(ByRef currentElement As System.Xml.XmlElement)
 
             ' Attribute names must match ParseXmlElement exactly, including the capitalised
             ' "FileStatusId".
@@ -568,14 +568,14 @@ Namespace Model
         ''' <summary>
         ''' Version 1.0 of the user-friendly format is the plain ToXml output.
         ''' </summary>
-        Protected Overrides Function ToUserFriendlyXmlVersion1_0(parentElement As Xml.XmlElement) As Xml.XmlElement
+        Protected Overrides Function ToUserFriendlyXmlVersion1_0(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
             Return Me.ToXml(parentElement)
         End Function
 
         ''' <summary>
         '''     Parses FileStatus from the XML. Should be compatible with ToXml() output
         ''' </summary>
-        Public Overloads Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As Xml.XmlElement) As FileStatus
+        Public Overloads Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As System.Xml.XmlElement) As FileStatus
             ' The element name must be exactly "FileStatus", the type name.
             If currentElement.Name <> GetType(FileStatus).Name Then
                 Throw New ArgumentException(String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", GetType(FileStatus).Name, currentElement.Name))
@@ -588,12 +588,12 @@ Namespace Model
         ''' Returns the first direct child element with the given name, or Nothing if there is none.
         ''' Non-element nodes with that name are skipped.
         ''' </summary>
-        Public Overloads Shared Function FromXml(ByVal provider As Provider, ByVal parentElement As Xml.XmlElement, ByVal name As String) As FileStatus
+        Public Overloads Shared Function FromXml(ByVal provider As Provider, ByVal parentElement As System.Xml.XmlElement, ByVal name As String) As FileStatus
             If parentElement.HasChildNodes Then
                 Dim child As Xml.XmlNode
                 For Each child In parentElement.ChildNodes
                     If child.Name = name Then
-                        Dim currentElement As Xml.XmlElement = TryCast(child, Xml.XmlElement)
+                        Dim currentElement As System.Xml.XmlElement = TryCast(child, System.Xml.XmlElement)
                         If currentElement IsNot Nothing Then
                             Return FileStatus.ParseXmlElement(provider, currentElement)
                         End If
@@ -605,7 +605,7 @@ Namespace Model
         End Function
 
 
-        Public Overloads Shared Function FromUserFriendlyXml(provider As Provider, currentElement As Xml.XmlElement, version As String) As GartaNia.Fundamentals.Model.FileStatus
+        Public Overloads Shared Function FromUserFriendlyXml(provider As Provider, currentElement As System.Xml.XmlElement, version As String) As GartaNia.Fundamentals.Model.FileStatus
             ' Only "1.0" is understood. Any other version throws NotImplementedException.
             Select Case version
                 Case "1.0"
@@ -615,7 +615,7 @@ Namespace Model
             End Select
         End Function
 
-        Protected Overloads Shared Function FromUserFriendlyXmlVersion1_0(provider As Provider, currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.FileStatus
+        Protected Overloads Shared Function FromUserFriendlyXmlVersion1_0(provider As Provider, currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.FileStatus
             Return FromXml(provider, currentElement)
         End Function
 
@@ -623,7 +623,7 @@ Namespace Model
         ''' Id, status and sort are always read. The other attributes are applied only when present,
         ''' so a missing one keeps the default: False, 0, the zero enum value, or Nothing.
         ''' </summary>
-        Private Overloads Shared Function ParseXmlElement(ByVal provider As Provider, ByVal currentElement As Xml.XmlElement) As FileStatus
+        Private Overloads Shared Function ParseXmlElement(ByVal provider As Provider, ByVal currentElement As System.Xml.XmlElement) As FileStatus
             Dim returnObject As FileStatus = FileStatus.Create(provider)
 
             returnObject.FileStatusId = GetInteger(currentElement, "FileStatusId")

@@ -118,9 +118,9 @@ Namespace Model
         End Function
 
 
-        Public Overloads Sub ToXml(ByVal parentElement As Xml.XmlElement, name As String)
+        Public Overloads Sub ToXml(ByVal parentElement As System.Xml.XmlElement, name As String)
 
-            Dim currentElement As Xml.XmlElement = parentElement.OwnerDocument.CreateElement(name)
+            Dim currentElement As System.Xml.XmlElement = parentElement.OwnerDocument.CreateElement(name)
             SetAttribute(currentElement, "fileStatusPropertyId", Me.FileStatusPropertyId)
             SetAttribute(currentElement, "fileStatusPropertyName", Me.FileStatusPropertyName)
             SetAttribute(currentElement, "isUniqueProperty", Me.IsUniqueProperty)
@@ -146,12 +146,12 @@ Namespace Model
         ''' <summary>
         ''' Returns the first direct child element with that name, or Nothing if there is none.
         ''' </summary>
-        Public Overloads Shared Function FromXml(ByVal provider As Provider, ByVal parentElement As Xml.XmlElement, ByVal name As String) As FileStatusProperty
+        Public Overloads Shared Function FromXml(ByVal provider As Provider, ByVal parentElement As System.Xml.XmlElement, ByVal name As String) As FileStatusProperty
             If parentElement.HasChildNodes Then
                 Dim child As Xml.XmlNode
                 For Each child In parentElement.ChildNodes
                     If child.Name = name Then
-                        Dim currentElement As Xml.XmlElement = TryCast(child, Xml.XmlElement)
+                        Dim currentElement As System.Xml.XmlElement = TryCast(child, System.Xml.XmlElement)
                         If currentElement IsNot Nothing Then
                             Dim returnObject As New FileStatusProperty(provider)
                             returnObject.FileStatusPropertyId = GetInteger(currentElement, "fileStatusPropertyId")

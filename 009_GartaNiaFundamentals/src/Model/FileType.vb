@@ -475,8 +475,8 @@ Namespace Model
         ''' </summary>
         ''' <param name="parentElement">XML element that will represent result of serialization.</param>
         ''' <returns>XML element that represents serialized object.</returns>
-        Public Overrides Function ToXml(ByVal parentElement As Xml.XmlElement) As Xml.XmlElement
-            Dim Result As Xml.XmlElement = MyBase.ToXml(parentElement)
+        Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+            Dim Result As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
             SetAttribute(Result, "fileTypeId", fileTypeId)
             SetAttribute(Result, "propertyProfileId", PropertyProfileId)
@@ -579,7 +579,7 @@ Namespace Model
         ''' </summary>
         ''' <param name="parentElement">XML element that will represent result of serialization.</param>
         ''' <remarks></remarks>
-        Protected Overrides Function ToUserFriendlyXmlVersion1_0(parentElement As Xml.XmlElement) As Xml.XmlElement
+        Protected Overrides Function ToUserFriendlyXmlVersion1_0(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
             ' The user-friendly format 1.0 is the same as the plain XML format.
             Return ToXml(parentElement)
         End Function

@@ -936,7 +936,7 @@ Namespace Model
         ''' already has a tag for name. Only the exact forms "&lt;name&gt;", "&lt;name /&gt;" and
         ''' "&lt;name/&gt;" count, matched with case; a tag carrying attributes is not detected.
         ''' </summary>
-        Public Shared Sub AddControlValue(ByRef stringBuilder As IO.StringWriter, ByVal name As String, ByVal value As String, ByVal extraCustomData As String)
+        Public Shared Sub AddControlValue(ByRef stringBuilder As System.IO.StringWriter, ByVal name As String, ByVal value As String, ByVal extraCustomData As String)
             If Not String.IsNullOrEmpty(value) Then
                 If String.IsNullOrEmpty(extraCustomData) OrElse
                    Not ((extraCustomData.Contains("<" & name & ">")) OrElse
@@ -949,7 +949,7 @@ Namespace Model
             End If
         End Sub
 
-        Public Shared Sub AddDoubleControlValue(provider As Provider, ByRef customDataBuilder As IO.StringWriter,
+        Public Shared Sub AddDoubleControlValue(provider As Provider, ByRef customDataBuilder As System.IO.StringWriter,
                                 doubleXamlControl As GartaNia.Fundamentals.Model.Designer.Double,
                                 extraCustomData As String)
             If doubleXamlControl Is Nothing OrElse String.IsNullOrEmpty(doubleXamlControl.BaseFieldAlias) Then
@@ -1013,7 +1013,7 @@ Namespace Model
         ''' Writes a self-closing "&lt;name /&gt;" unless extraCustomData already holds one of the
         ''' three tag forms for name.
         ''' </summary>
-        Public Shared Sub AddEmptyValue(ByRef stringBuilder As IO.StringWriter, ByVal name As String, ByVal extraCustomData As String)
+        Public Shared Sub AddEmptyValue(ByRef stringBuilder As System.IO.StringWriter, ByVal name As String, ByVal extraCustomData As String)
             If String.IsNullOrEmpty(extraCustomData) OrElse
                Not ((extraCustomData.Contains("<" & name & ">")) OrElse
                     (extraCustomData.Contains("<" & name & " />")) OrElse
@@ -1028,7 +1028,7 @@ Namespace Model
         ''' "&lt;name&gt;&amp;lt;link type="2"&amp;gt;x&amp;lt;/link&amp;gt;&lt;/name&gt;". value
         ''' itself is not escaped before formatting.
         ''' </summary>
-        Public Shared Sub AddLinkValue(ByRef stringBuilder As IO.StringWriter, ByVal name As String, ByVal type As LinkType, ByVal value As String, ByVal extraCustomData As String)
+        Public Shared Sub AddLinkValue(ByRef stringBuilder As System.IO.StringWriter, ByVal name As String, ByVal type As LinkType, ByVal value As String, ByVal extraCustomData As String)
             If Not String.IsNullOrEmpty(value) Then
                 If String.IsNullOrEmpty(extraCustomData) OrElse
                        Not (extraCustomData.Contains("<" & name & ">")) Then

@@ -1,13 +1,69 @@
+Imports System.Xml
+Imports GartaNia.Fundamentals.Enums
+
 Namespace Model
     ''' <summary>
-    ''' SKELETON
+    ''' NumberSeries record. Written from its callers and from the providers that load and save it
+    ''' (property names and types as those providers read and write them).
     ''' </summary>
     Public Class NumberSeries
         Inherits GartaNiaObject
 
+        Public Enum NumberSeriesType
+            Document = 0
+            File = 1
+            Template = 2
+        End Enum
+
+        Protected Sub New()
+            MyBase.New()
+        End Sub
+
         Public Sub New(ByVal provider As Provider)
             MyBase.New(provider)
         End Sub
+
+        Public Property NumberSeriesId As Integer
+        Public Property DisplayName As String
+        Public Property Equation As String
+        Public Property NextNumber As Integer
+        Public Property Type As Integer
+
+        Public Shared Function Create(ByVal provider As Provider) As NumberSeries
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return New NumberSeries(provider)
+        End Function
+
+        Public Overrides Function ToXml(ByVal parentElement As XmlElement) As XmlElement
+            Dim element As XmlElement = MyBase.ToXml(parentElement)
+            SetAttribute(element, "numberSeriesId", NumberSeriesId)
+            SetAttribute(element, "displayName", DisplayName)
+            SetAttribute(element, "equation", Equation)
+            SetAttribute(element, "nextNumber", NextNumber)
+            SetAttribute(element, "type", Type)
+            Return element
+        End Function
+
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As XmlElement) As NumberSeries
+            If currentElement Is Nothing Then Throw New ArgumentNullException("currentElement")
+            Dim result As New NumberSeries(provider)
+            result.NumberSeriesId = GetInteger(currentElement, "numberSeriesId")
+            result.DisplayName = GetString(currentElement, "displayName")
+            result.Equation = GetString(currentElement, "equation")
+            result.NextNumber = GetInteger(currentElement, "nextNumber")
+            result.Type = GetInteger(currentElement, "type")
+            Return result
+        End Function
+
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal parentElement As XmlElement, ByVal name As String) As NumberSeries
+            Dim element As XmlElement = TryCast(parentElement.SelectSingleNode(name), XmlElement)
+            If element Is Nothing Then Return Nothing
+            Return FromXml(provider, TryCast(element.FirstChild, XmlElement))
+        End Function
+
+        Public Shared Function FromUserFriendlyXml(ByVal provider As Provider, ByVal currentElement As XmlElement, ByVal version As String) As NumberSeries
+            Return FromXml(provider, currentElement)
+        End Function
 
     End Class
 End Namespace

@@ -1,13 +1,60 @@
+Imports System.Xml
+Imports GartaNia.Fundamentals.Enums
+
 Namespace Model
     ''' <summary>
-    ''' SKELETON
+    ''' NumberSeriesYear record. Written from its callers and from the providers that load and save it
+    ''' (property names and types as those providers read and write them).
     ''' </summary>
     Public Class NumberSeriesYear
         Inherits GartaNiaObject
 
+        Protected Sub New()
+            MyBase.New()
+        End Sub
+
         Public Sub New(ByVal provider As Provider)
             MyBase.New(provider)
         End Sub
+
+        Public Property NumberSeriesYearId As Integer
+        Public Property NumberSeriesId As Integer
+        Public Property Year As Integer
+        Public Property NextNumber As Integer
+
+        Public Shared Function Create(ByVal provider As Provider) As NumberSeriesYear
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return New NumberSeriesYear(provider)
+        End Function
+
+        Public Overrides Function ToXml(ByVal parentElement As XmlElement) As XmlElement
+            Dim element As XmlElement = MyBase.ToXml(parentElement)
+            SetAttribute(element, "numberSeriesYearId", NumberSeriesYearId)
+            SetAttribute(element, "numberSeriesId", NumberSeriesId)
+            SetAttribute(element, "year", Year)
+            SetAttribute(element, "nextNumber", NextNumber)
+            Return element
+        End Function
+
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As XmlElement) As NumberSeriesYear
+            If currentElement Is Nothing Then Throw New ArgumentNullException("currentElement")
+            Dim result As New NumberSeriesYear(provider)
+            result.NumberSeriesYearId = GetInteger(currentElement, "numberSeriesYearId")
+            result.NumberSeriesId = GetInteger(currentElement, "numberSeriesId")
+            result.Year = GetInteger(currentElement, "year")
+            result.NextNumber = GetInteger(currentElement, "nextNumber")
+            Return result
+        End Function
+
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal parentElement As XmlElement, ByVal name As String) As NumberSeriesYear
+            Dim element As XmlElement = TryCast(parentElement.SelectSingleNode(name), XmlElement)
+            If element Is Nothing Then Return Nothing
+            Return FromXml(provider, TryCast(element.FirstChild, XmlElement))
+        End Function
+
+        Public Shared Function FromUserFriendlyXml(ByVal provider As Provider, ByVal currentElement As XmlElement, ByVal version As String) As NumberSeriesYear
+            Return FromXml(provider, currentElement)
+        End Function
 
     End Class
 End Namespace

@@ -529,7 +529,7 @@ Namespace Model
 		''' Gets the module provider
 		''' </summary>
 		''' <value>The module provider</value>
-		Public MustOverride ReadOnly Property [Module] As [Module]
+		Public MustOverride ReadOnly Property [Module] As Providers.[Module]
 
 		''' <summary>
 		''' Gets the most recently used (entry) provider

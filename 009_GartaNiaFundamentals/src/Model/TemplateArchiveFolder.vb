@@ -1,13 +1,69 @@
+Imports System.Xml
+Imports GartaNia.Fundamentals.Enums
+
 Namespace Model
     ''' <summary>
-    ''' SKELETON
+    ''' TemplateArchiveFolder record. Written from its callers and from the providers that load and save it
+    ''' (property names and types as those providers read and write them).
     ''' </summary>
     Public Class TemplateArchiveFolder
         Inherits GartaNiaObject
 
+        ''' <summary>
+        ''' Date ranges the template archive is split into, numbered as in the other archive folders.
+        ''' </summary>
+        Public Enum FolderTypes
+            Today = 1
+            Yesterday = 2
+            ThisWeek = 3
+            ThisMonth = 4
+            ThisYear = 5
+            LastWeek = 6
+            LastMonth = 7
+            LastYear = 8
+            Archive = 9
+        End Enum
+
+        Protected Sub New()
+            MyBase.New()
+        End Sub
+
         Public Sub New(ByVal provider As Provider)
             MyBase.New(provider)
         End Sub
+
+        Public Property FolderType As FolderTypes
+        Public Property TemplateCount As Integer
+
+        Public Shared Function Create(ByVal provider As Provider) As TemplateArchiveFolder
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return New TemplateArchiveFolder(provider)
+        End Function
+
+        Public Overrides Function ToXml(ByVal parentElement As XmlElement) As XmlElement
+            Dim element As XmlElement = MyBase.ToXml(parentElement)
+            SetAttribute(element, "folderType", CInt(FolderType))
+            SetAttribute(element, "templateCount", TemplateCount)
+            Return element
+        End Function
+
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As XmlElement) As TemplateArchiveFolder
+            If currentElement Is Nothing Then Throw New ArgumentNullException("currentElement")
+            Dim result As New TemplateArchiveFolder(provider)
+            result.FolderType = CType(GetInteger(currentElement, "folderType"), FolderTypes)
+            result.TemplateCount = GetInteger(currentElement, "templateCount")
+            Return result
+        End Function
+
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal parentElement As XmlElement, ByVal name As String) As TemplateArchiveFolder
+            Dim element As XmlElement = TryCast(parentElement.SelectSingleNode(name), XmlElement)
+            If element Is Nothing Then Return Nothing
+            Return FromXml(provider, TryCast(element.FirstChild, XmlElement))
+        End Function
+
+        Public Shared Function FromUserFriendlyXml(ByVal provider As Provider, ByVal currentElement As XmlElement, ByVal version As String) As TemplateArchiveFolder
+            Return FromXml(provider, currentElement)
+        End Function
 
     End Class
 End Namespace

@@ -41,7 +41,7 @@ Namespace Model
 
 
     Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
-      Dim aXmlElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+      Dim aXmlElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
       SetAttribute(aXmlElement, "bold", Bold)
       SetAttribute(aXmlElement, "italic", Italic)
@@ -67,7 +67,7 @@ Namespace Model
     ''' <param name="currentElement">The xmlElement to serialize from</param>
     ''' <returns>Returns a new instance of NodeFont based on xmlData</returns>
     Public Shared Function FromXml(provider As Provider,
-                                   currentElement As Xml.XmlElement) As TreeNodeFont
+                                   currentElement As System.Xml.XmlElement) As TreeNodeFont
 
       ' The element name must match the class name exactly. If currentElement is Nothing, for
       ' example when FromXmlString finds no child element, reading Name throws before this check

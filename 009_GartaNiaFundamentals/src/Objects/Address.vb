@@ -33,14 +33,14 @@ Public Class Address
         End Set
     End Property
 
-    Public Sub New(currentElement As Xml.XmlElement)
+    Public Sub New(currentElement As System.Xml.XmlElement)
         Me.New()
 
         FromXml(currentElement)
 
     End Sub
 
-    Public Overrides Sub FromXml(currentElement As Xml.XmlElement)
+    Public Overrides Sub FromXml(currentElement As System.Xml.XmlElement)
         MyBase.FromXml(currentElement)
 
         ' Attribute names are PascalCase here, unlike the lowercase names in most other classes;
@@ -64,8 +64,8 @@ Public Class Address
 
     End Sub
 
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-        Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+        Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
         ' Attribute order differs from FromXml, which is harmless because attributes are read by
         ' name, not position.

@@ -18,15 +18,15 @@ Public Class AddressBook
 
     End Sub
 
-    Public Sub New(currentElement As Xml.XmlElement)
+    Public Sub New(currentElement As System.Xml.XmlElement)
         Me.New()
 
         FromXml(currentElement)
 
     End Sub
 
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-        Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+        Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
         ' Attribute names are camelCase and case-sensitive; FromXml must use the same spelling to
         ' read them back.
@@ -38,7 +38,7 @@ Public Class AddressBook
 
     End Function
 
-    Public Overrides Sub FromXml(currentElement As Xml.XmlElement)
+    Public Overrides Sub FromXml(currentElement As System.Xml.XmlElement)
         MyBase.FromXml(currentElement)
 
         _AddressBookId = GetAttributeValueInteger(currentElement, "addressBookId")
@@ -91,7 +91,7 @@ Public Class AddressBookList
     ''' <summary>
     ''' Starts empty, then loads address books from the element through the base list's FromXml.
     ''' </summary>
-    Public Sub New(currentElement As Xml.XmlElement)
+    Public Sub New(currentElement As System.Xml.XmlElement)
         Me.New()
 
         FromXml(currentElement)

@@ -16,7 +16,7 @@ Public Class AddressList
     ''' <summary>
     ''' Starts empty, then loads addresses from the element through the base list's FromXml.
     ''' </summary>
-    Public Sub New(currentElement As Xml.XmlElement)
+    Public Sub New(currentElement As System.Xml.XmlElement)
         Me.New()
 
         FromXml(currentElement)

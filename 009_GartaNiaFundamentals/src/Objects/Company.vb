@@ -30,7 +30,7 @@ Public Class Company
 
     End Sub
 
-    Public Sub New(currentElement As Xml.XmlElement)
+    Public Sub New(currentElement As System.Xml.XmlElement)
         Me.New()
 
         FromXml(currentElement)
@@ -131,8 +131,8 @@ Public Class Company
         End Get
     End Property
 
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-        Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+        Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
         ' The company id goes to the attribute id, not companyId; FromXml reads the same name.
         SetAttributeValue(currentElement, "id", _CompanyId)
@@ -149,7 +149,7 @@ Public Class Company
 
     End Function
 
-    Public Overrides Sub FromXml(currentElement As Xml.XmlElement)
+    Public Overrides Sub FromXml(currentElement As System.Xml.XmlElement)
         MyBase.FromXml(currentElement)
 
         _CompanyId = GetAttributeValueInteger(currentElement, "id")
@@ -157,7 +157,7 @@ Public Class Company
         _AddressBookId = GetAttributeValueInteger(currentElement, "addressBookId")
 
         ' Every child node must be an element; other node types fail the cast and throw.
-        For Each childElement As Xml.XmlElement In currentElement.ChildNodes
+        For Each childElement As System.Xml.XmlElement In currentElement.ChildNodes
 
             ' Children are matched by list class names; elements with other names are skipped, and
             ' renaming a list class stops it being read.

@@ -16,7 +16,7 @@ Public Class CompanyList
     ''' <summary>
     ''' Starts empty, then loads companies from the element via the base FromXml.
     ''' </summary>
-    Public Sub New(xmlElement As Xml.XmlElement)
+    Public Sub New(xmlElement As System.Xml.XmlElement)
         Me.New()
         FromXml(xmlElement)
 

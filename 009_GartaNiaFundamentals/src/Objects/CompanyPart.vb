@@ -11,7 +11,7 @@ Public Class CompanyPart
         MyBase.New()
     End Sub
 
-    Public Sub New(currentElement As Xml.XmlElement)
+    Public Sub New(currentElement As System.Xml.XmlElement)
         Me.New()
 
         FromXml(currentElement)
@@ -22,7 +22,7 @@ Public Class CompanyPart
     ''' Unlike ToXml, this does not call the base method, so nothing the base class reads is loaded
     ''' here.
     ''' </summary>
-    Public Overrides Sub FromXml(currentElement As Xml.XmlElement)
+    Public Overrides Sub FromXml(currentElement As System.Xml.XmlElement)
         ' A missing element throws ArgumentNullException naming this class in the message.
         If currentElement Is Nothing Then
             Throw New ArgumentNullException("currentElement", String.Format("Class {0}", Me.GetType().ToString()))
@@ -37,8 +37,8 @@ Public Class CompanyPart
 
     End Sub
 
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-        Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+        Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
         SetAttributeValue(currentElement, "PartId", PartId)
         SetAttributeValue(currentElement, "PartTableId", CInt(PartTableId))

@@ -16,7 +16,7 @@ Public Class CompanyPartList
     ''' <summary>
     ''' Starts empty, then loads company parts from the element via the base FromXml.
     ''' </summary>
-    Public Sub New(currentElement As Xml.XmlElement)
+    Public Sub New(currentElement As System.Xml.XmlElement)
         Me.New()
 
 

@@ -12,7 +12,7 @@ Namespace Objects
         Public Sub New()
             MyBase.New()
         End Sub
-        Public Sub New(ByVal currentElement As Xml.XmlElement)
+        Public Sub New(ByVal currentElement As System.Xml.XmlElement)
             Me.New()
             Me.FromXml(currentElement)
         End Sub
@@ -22,12 +22,12 @@ Namespace Objects
         ''' after the list's type name, "UserArrayList", so renaming that class changes the element
         ''' stored XML must have.
         ''' </summary>
-        Public Overrides Sub FromXml(currentElement As Xml.XmlElement)
+        Public Overrides Sub FromXml(currentElement As System.Xml.XmlElement)
             MyBase.FromXml(currentElement)
             Me.Users.FromXml(currentElement.SelectSingleNode(Me.Users.GetType.Name))
         End Sub
-        Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-            Dim nodeElement As Xml.XmlElement
+        Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+            Dim nodeElement As System.Xml.XmlElement
             nodeElement = MyBase.ToXml(parentElement)
             nodeElement.AppendChild(Me.Users.ToXml(nodeElement))
             Return nodeElement
@@ -52,7 +52,7 @@ Namespace Objects
     ''' Group attributes stored as XML attributes on one element.
     ''' </summary>
     Public Class GroupBase
-        Inherits Core.ObjectBase
+        Inherits Objects.ObjectBase
 
         Private _Id As Integer
         Private _Name As String
@@ -69,12 +69,12 @@ Namespace Objects
         Public Sub New()
             MyBase.New()
         End Sub
-        Public Sub New(ByVal currentElement As Xml.XmlElement)
+        Public Sub New(ByVal currentElement As System.Xml.XmlElement)
             Me.New()
             Me.FromXml(currentElement)
         End Sub
 
-        Public Overrides Sub FromXml(currentElement As Xml.XmlElement)
+        Public Overrides Sub FromXml(currentElement As System.Xml.XmlElement)
             MyBase.FromXml(currentElement)
             _Id = Me.GetAttributeValueInteger(currentElement, "id")
             _Name = Me.GetAttributeValue(currentElement, "name")
@@ -90,8 +90,8 @@ Namespace Objects
             ' Read only when present, so elements without it keep the default False.
             If CurrentElement.Attributes("isLocal") IsNot Nothing Then _IsLocal = Me.GetAttributeValueBoolean(CurrentElement, "isLocal")
         End Sub
-        Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-            Dim nodeElement As Xml.XmlElement
+        Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+            Dim nodeElement As System.Xml.XmlElement
             nodeElement = MyBase.ToXml(parentElement)
             Me.SetAttributeValue(nodeElement, "id", _Id)
             Me.SetAttributeValue(nodeElement, "name", _Name)
@@ -205,7 +205,7 @@ Namespace Objects
             MyBase.New()
         End Sub
 
-        Public Sub New(ByVal currentElement As Xml.XmlElement)
+        Public Sub New(ByVal currentElement As System.Xml.XmlElement)
             Me.New()
             Me.FromXml(currentElement)
         End Sub
@@ -219,7 +219,7 @@ Namespace Objects
             MyBase.New()
         End Sub
 
-        Public Sub New(ByVal currentElement As Xml.XmlElement)
+        Public Sub New(ByVal currentElement As System.Xml.XmlElement)
             Me.New()
             Me.FromXml(currentElement)
         End Sub

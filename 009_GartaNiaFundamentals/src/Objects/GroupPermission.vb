@@ -23,18 +23,18 @@ Namespace Objects
       Me.TransactionUserId = TransactionUserId
     End Sub
 
-    Public Sub New(xmlElement As Xml.XmlElement)
+    Public Sub New(xmlElement As System.Xml.XmlElement)
       Me.New()
       Me.FromXml(xmlElement)
     End Sub
 
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
       ToXml = MyBase.ToXml(parentElement)
       ' Written on the same element as the base attributes, after them.
       SetAttributeValue(ToXml, "groupid", _groupId)
     End Function
 
-    Public Overrides Sub FromXml(currentElement As Xml.XmlElement)
+    Public Overrides Sub FromXml(currentElement As System.Xml.XmlElement)
       MyBase.FromXml(currentElement)
       ' The base attributes are read first, then groupid from the same element.
       _groupId = GetAttributeValueInteger(currentElement, "groupid")

@@ -22,12 +22,12 @@ Namespace Objects
             ParentType = Enums.NodeType.JournalItem
         End Sub
 
-        Public Sub New(ByVal currentElement As Xml.XmlElement)
+        Public Sub New(ByVal currentElement As System.Xml.XmlElement)
             MyBase.New(currentElement)
         End Sub
 
-        Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-            Dim nodeElement As Xml.XmlElement
+        Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+            Dim nodeElement As System.Xml.XmlElement
             nodeElement = MyBase.ToXml(parentElement)
             SetAttributeValue(nodeElement, "id", _Id)
             SetAttributeValue(nodeElement, "alias", _Alias)
@@ -39,7 +39,7 @@ Namespace Objects
             SetAttributeValue(nodeElement, "path", _Path)
             Return nodeElement
         End Function
-        Public Overrides Sub FromXml(currentElement As Xml.XmlElement)
+        Public Overrides Sub FromXml(currentElement As System.Xml.XmlElement)
             MyBase.FromXml(currentElement)
             _Id = GetAttributeValueInteger(currentElement, "id")
             _Alias = GetAttributeValueString(currentElement, "alias")
@@ -109,7 +109,7 @@ Namespace Objects
         Public Sub New()
             MyBase.New()
         End Sub
-        Public Sub New(ByVal currentElement As Xml.XmlElement)
+        Public Sub New(ByVal currentElement As System.Xml.XmlElement)
             Me.New()
             Me.FromXml(currentElement)
         End Sub
@@ -120,7 +120,7 @@ Namespace Objects
     ''' Links RecordId in table TableId to JournalItemId.
     ''' </summary>
     Public Class JournalItemSelection
-        Inherits Core.ObjectBase
+        Inherits Objects.ObjectBase
 
         Property RecordId As Integer
         Property TableId As Enums.TableId
@@ -129,12 +129,12 @@ Namespace Objects
         Public Sub New()
             MyBase.New()
         End Sub
-        Public Sub New(ByVal currentElement As Xml.XmlElement)
+        Public Sub New(ByVal currentElement As System.Xml.XmlElement)
             FromXml(currentElement)
         End Sub
 
-        Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-            Dim nodeElement As Xml.XmlElement
+        Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+            Dim nodeElement As System.Xml.XmlElement
             nodeElement = MyBase.ToXml(parentElement)
             SetAttributeValue(nodeElement, "recordId", RecordId)
             ' The enum is stored as its integer value.
@@ -142,7 +142,7 @@ Namespace Objects
             SetAttributeValue(nodeElement, "journalItemId", JournalItemId)
             Return nodeElement
         End Function
-        Public Overrides Sub FromXml(currentElement As Xml.XmlElement)
+        Public Overrides Sub FromXml(currentElement As System.Xml.XmlElement)
             MyBase.FromXml(currentElement)
             RecordId = GetAttributeValueInteger(currentElement, "recordId")
             ' Any integer is assigned to the enum as is; it is not checked against the defined
@@ -158,7 +158,7 @@ Namespace Objects
         Public Sub New()
             MyBase.New()
         End Sub
-        Public Sub New(ByVal currentElement As Xml.XmlElement)
+        Public Sub New(ByVal currentElement As System.Xml.XmlElement)
             Me.New()
             Me.FromXml(currentElement)
         End Sub

@@ -5,7 +5,7 @@ Namespace Objects
     ''' overloads.
     ''' </summary>
     Public Class Label
-        Inherits Core.ObjectBase
+        Inherits Objects.ObjectBase
 
         Private _LabelAlias As String
         Private _Text As String
@@ -13,18 +13,18 @@ Namespace Objects
         Public Sub New()
             MyBase.New()
         End Sub
-        Public Sub New(ByVal currentElement As Xml.XmlElement)
+        Public Sub New(ByVal currentElement As System.Xml.XmlElement)
             Me.New
             FromXml(currentElement)
         End Sub
 
-        Public Overrides Sub FromXml(currentElement As Xml.XmlElement)
+        Public Overrides Sub FromXml(currentElement As System.Xml.XmlElement)
             MyBase.FromXml(currentElement)
             _LabelAlias = GetAttributeValue(currentElement, "alias")
             _Text = GetAttributeValue(currentElement, "text")
         End Sub
-        Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-            Dim nodeElement As Xml.XmlElement
+        Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+            Dim nodeElement As System.Xml.XmlElement
             nodeElement = MyBase.ToXml(parentElement)
             SetAttributeValue(nodeElement, "alias", _LabelAlias)
             SetAttributeValue(nodeElement, "text", _Text)

@@ -55,7 +55,7 @@ Partial Public Class LabelHashTable
 		Me.Language = language
 	End Sub
 
-	Public Sub New(currentElement As Xml.XmlElement)
+	Public Sub New(currentElement As System.Xml.XmlElement)
 		Me.New()
 		FromXml(currentElement)
 	End Sub
@@ -70,7 +70,7 @@ Partial Public Class LabelHashTable
 		If currentElement.HasChildNodes Then
 			' Every child node must be an element, because a text or comment node fails this cast.
 			' Each label is keyed by its LabelAlias as it stands.
-			For Each labelElement As Xml.XmlElement In currentElement.ChildNodes
+			For Each labelElement As System.Xml.XmlElement In currentElement.ChildNodes
 				Dim newLabel = New Label(labelElement)
 				MyBase.Add(newLabel.LabelAlias, newLabel)
 			Next

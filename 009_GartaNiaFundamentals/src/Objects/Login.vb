@@ -1,7 +1,7 @@
 Namespace Objects
 
     Public Class Login
-        Inherits Core.ObjectBase
+        Inherits Objects.ObjectBase
 
         ''' <summary>
         ''' The numeric form of the dotted address, computed once in the constructor.
@@ -37,7 +37,7 @@ Namespace Objects
             _GUID = gUID
             _Ip = IpToNumber(_IpString)
         End Sub
-        Public Sub New(xmlElement As Xml.XmlElement)
+        Public Sub New(xmlElement As System.Xml.XmlElement)
             Me.FromXml(xmlElement)
         End Sub
 
@@ -56,11 +56,11 @@ Namespace Objects
             End Try
         End Function
 
-        Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
+        Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
             Return MyBase.ToXml(parentElement)
         End Function
 
-        Public Overrides Sub FromXml(currentElement As Xml.XmlElement)
+        Public Overrides Sub FromXml(currentElement As System.Xml.XmlElement)
             MyBase.FromXml(currentElement)
         End Sub
     End Class

@@ -13,7 +13,7 @@ Namespace Objects
       MyBase.New()
     End Sub
 
-    '''<summary>Class OUFolder constructor that deserializes contents from the specified Xml.XmlElement.</summary>
+    '''<summary>Class OUFolder constructor that deserializes contents from the specified System.Xml.XmlElement.</summary>
     '''<param name="xmlElement">Object contents source</param>
     Public Sub New(xmlElement As XmlElement)
       Me.New()

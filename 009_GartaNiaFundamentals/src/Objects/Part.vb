@@ -27,7 +27,7 @@ Namespace Objects
       MyBase.new()
     End Sub
 
-    Public Sub New(ByVal currentElement As Xml.XmlElement)
+    Public Sub New(ByVal currentElement As System.Xml.XmlElement)
       Me.New()
       Me.FromXml(currentElement)
     End Sub
@@ -78,7 +78,7 @@ Namespace Objects
     End Property
 
 #Region "XML"
-    Public Overrides Sub FromXml(ByVal currentElement As Xml.XmlElement)
+    Public Overrides Sub FromXml(ByVal currentElement As System.Xml.XmlElement)
       MyBase.FromXml(currentElement)
       ' Attribute names are case-sensitive and must match ToXml. The order in which attributes are
       ' read does not matter.
@@ -90,7 +90,7 @@ Namespace Objects
       _DisplayName = GetAttributeValueString(currentElement, "DisplayName")
     End Sub
 
-    Public Overrides Function ToXml(ByVal parentElement As Xml.XmlElement) As Xml.XmlElement
+    Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
       ToXml = MyBase.ToXml(parentElement)
       SetAttributeValue(ToXml, "PartId", _PartId)
       SetAttributeValue(ToXml, "PartTableId", _PartTableId)

@@ -38,7 +38,7 @@ Namespace Objects
     Public Property CreatedByName As String = ""
     Public Property CreatedBy_DisplayName As String
 
-    Public Overloads Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
+    Public Overloads Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
       ToXml = MyBase.ToXml(parentElement)
 
       SetAttributeValue(ToXml, "id", Me.Id)
@@ -67,7 +67,7 @@ Namespace Objects
     ''' Attribute names must match those written by ToXml exactly, because XML attribute names are
     ''' case-sensitive.
     ''' </summary>
-    Public Overrides Sub FromXml(currentElement As Xml.XmlElement)
+    Public Overrides Sub FromXml(currentElement As System.Xml.XmlElement)
       MyBase.FromXml(currentElement)
 
       Id = GetAttributeValueInteger(currentElement, "id")
@@ -96,7 +96,7 @@ Namespace Objects
     ''' <summary>
     ''' FromXml is overridable, so the most-derived override runs here.
     ''' </summary>
-    Public Sub New(xmlElement As Xml.XmlElement)
+    Public Sub New(xmlElement As System.Xml.XmlElement)
       Me.New()
       Me.FromXml(xmlElement)
     End Sub

@@ -26,7 +26,7 @@ Namespace Objects
     End Sub
 
     <Obsolete("Constructor of this class has been obsolete in scope of 3886 task")>
-    Public Sub New(ByVal currentElement As Xml.XmlElement)
+    Public Sub New(ByVal currentElement As System.Xml.XmlElement)
       Me.New()
       Me.FromXml(currentElement)
     End Sub
@@ -185,7 +185,7 @@ Namespace Objects
       ' Every child node must be an element for this loop's cast. Children named after none of the
       ' three list types are ignored. FromXml is called on the existing list instances rather than
       ' replacing them.
-      For Each lElement As Xml.XmlElement In currentElement.ChildNodes
+      For Each lElement As System.Xml.XmlElement In currentElement.ChildNodes
         Select Case lElement.Name
           Case GetType(EmailAddressList).Name
             _EmailAddresses.FromXml(lElement)

@@ -16,7 +16,7 @@ Namespace Objects
     End Sub
 
     <Obsolete("FromXml method has been obsolete in scope of 3886 task")>
-    Public Overrides Sub FromXml(ByVal currentElement As Xml.XmlElement)
+    Public Overrides Sub FromXml(ByVal currentElement As System.Xml.XmlElement)
       ' Fails at once with the class name in the message, instead of failing later on a null
       ' attribute lookup.
       If currentElement Is Nothing Then
@@ -33,7 +33,7 @@ Namespace Objects
     End Sub
 
     <Obsolete("ToXml method has been obsolete in scope of 3886 task")>
-    Public Overrides Function ToXml(ByVal parentElement As Xml.XmlElement) As Xml.XmlElement
+    Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
       ToXml = MyBase.ToXml(parentElement)
       SetAttributeValue(ToXml, "PartId", PartId)
       SetAttributeValue(ToXml, "PartTableId", PartTableId)

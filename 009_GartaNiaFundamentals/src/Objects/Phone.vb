@@ -71,7 +71,7 @@ Namespace Objects
       End Set
     End Property
 
-    Public Sub New(ByVal currentElement As Xml.XmlElement)
+    Public Sub New(ByVal currentElement As System.Xml.XmlElement)
       Me.New()
       Me.FromXml(currentElement)
     End Sub
@@ -80,7 +80,7 @@ Namespace Objects
     ''' Attribute names are case-sensitive and must match ToXml. TableId is read as an Integer and
     ''' converted to the enum without a range check.
     ''' </summary>
-    Public Overrides Sub FromXml(ByVal currentElement As Xml.XmlElement)
+    Public Overrides Sub FromXml(ByVal currentElement As System.Xml.XmlElement)
       MyBase.FromXml(currentElement)
       _PhoneId = GetAttributeValueInteger(currentElement, "PhoneId")
       _PhoneNumber = GetAttributeValueString(currentElement, "PhoneNumber")
@@ -90,7 +90,7 @@ Namespace Objects
       _Primary = GetAttributeValueBoolean(currentElement, "Primary")
     End Sub
 
-    Public Overrides Function ToXml(ByVal parentElement As Xml.XmlElement) As Xml.XmlElement
+    Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
       ToXml = MyBase.ToXml(parentElement)
       SetAttributeValue(ToXml, "PhoneId", _PhoneId)
       SetAttributeValue(ToXml, "PhoneNumber", _PhoneNumber)
@@ -117,7 +117,7 @@ Namespace Objects
     ''' <summary>
     ''' Reading the element is left to the list base class FromXml.
     ''' </summary>
-    Public Sub New(ByVal currentElement As Xml.XmlElement)
+    Public Sub New(ByVal currentElement As System.Xml.XmlElement)
       Me.New()
       Me.FromXml(currentElement)
     End Sub

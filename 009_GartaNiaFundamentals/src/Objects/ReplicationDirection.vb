@@ -40,7 +40,7 @@ Public Class ReplicationDirection
         MyBase.New()
     End Sub
 
-    Public Sub New(ByVal xmlElement As Xml.XmlElement)
+    Public Sub New(ByVal xmlElement As System.Xml.XmlElement)
         Me.New()
         FromXml(xmlElement)
     End Sub
@@ -56,7 +56,7 @@ Public Class ReplicationDirection
     End Sub
 
     Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
-        Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+        Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
         SetAttributeValue(currentElement, "ProfileId", _profileId)
         SetAttributeValue(currentElement, "FromDocumentStoreId", _fromDocumentStoreId)
         SetAttributeValue(currentElement, "ToDocumentStoreId", _toDocumentStoreId)
@@ -74,7 +74,7 @@ Public Class ReplicationDirectionArrayList
         MyBase.New()
     End Sub
 
-    Public Sub New(ByVal xmlElement As Xml.XmlElement)
+    Public Sub New(ByVal xmlElement As System.Xml.XmlElement)
         Me.New()
         FromXml(xmlElement)
     End Sub

@@ -29,7 +29,7 @@ Public Class ReplicationDocumentType
         MyBase.New()
     End Sub
 
-    Public Sub New(ByVal xmlElement As Xml.XmlElement)
+    Public Sub New(ByVal xmlElement As System.Xml.XmlElement)
         Me.New()
         FromXml(xmlElement)
     End Sub
@@ -44,7 +44,7 @@ Public Class ReplicationDocumentType
     End Sub
 
     Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
-        Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+        Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
         SetAttributeValue(currentElement, "ProfileId", _profileId)
         SetAttributeValue(currentElement, "DocumentTypeId", _documentTypeId)
         Return currentElement
@@ -61,7 +61,7 @@ Public Class ReplicationDocumentTypeArrayList
         MyBase.New()
     End Sub
 
-    Public Sub New(ByVal xmlElement As Xml.XmlElement)
+    Public Sub New(ByVal xmlElement As System.Xml.XmlElement)
         Me.New()
         FromXml(xmlElement)
     End Sub
@@ -112,7 +112,7 @@ Public Class ReplicationFileType
         MyBase.New()
     End Sub
 
-    Public Sub New(ByVal xmlElement As Xml.XmlElement)
+    Public Sub New(ByVal xmlElement As System.Xml.XmlElement)
         Me.New()
         FromXml(xmlElement)
     End Sub
@@ -127,7 +127,7 @@ Public Class ReplicationFileType
     End Sub
 
     Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
-        Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+        Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
         SetAttributeValue(currentElement, "ProfileId", _profileId)
         SetAttributeValue(currentElement, "FileTypeId", _fileTypeId)
         Return currentElement
@@ -144,7 +144,7 @@ Public Class ReplicationFileTypeArrayList
         MyBase.New()
     End Sub
 
-    Public Sub New(ByVal xmlElement As Xml.XmlElement)
+    Public Sub New(ByVal xmlElement As System.Xml.XmlElement)
         Me.New()
         FromXml(xmlElement)
     End Sub
@@ -185,7 +185,7 @@ Public Class ReplicationDocumentExtension
         MyBase.New()
     End Sub
 
-    Public Sub New(ByVal xmlElement As Xml.XmlElement)
+    Public Sub New(ByVal xmlElement As System.Xml.XmlElement)
         Me.New()
         FromXml(xmlElement)
     End Sub
@@ -197,7 +197,7 @@ Public Class ReplicationDocumentExtension
     End Sub
 
     Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
-        Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+        Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
         SetAttributeValue(currentElement, "ProfileId", _profileId)
         SetAttributeValue(currentElement, "Ext", _ext)
         Return currentElement
@@ -214,7 +214,7 @@ Public Class ReplicationDocumentExtensionArrayList
         MyBase.New()
     End Sub
 
-    Public Sub New(ByVal xmlElement As Xml.XmlElement)
+    Public Sub New(ByVal xmlElement As System.Xml.XmlElement)
         Me.New()
         FromXml(xmlElement)
     End Sub

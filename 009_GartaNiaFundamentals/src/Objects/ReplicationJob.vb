@@ -17,7 +17,7 @@ Public Class ReplicationJob
         MyBase.New()
     End Sub
 
-    Public Sub New(ByVal xmlElement As Xml.XmlElement)
+    Public Sub New(ByVal xmlElement As System.Xml.XmlElement)
         Me.New()
         FromXml(xmlElement)
     End Sub

@@ -21,13 +21,13 @@ Public Class ReplicationProfileRelation
     ''' <summary>
     ''' Me.New runs first so every field holds its default before FromXml overwrites it.
     ''' </summary>
-    Public Sub New(ByVal xmlElement As Xml.XmlElement)
+    Public Sub New(ByVal xmlElement As System.Xml.XmlElement)
         Me.New()
         FromXml(xmlElement)
     End Sub
 
     Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
-        Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+        Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
         SetAttributeValue(currentElement, "RelationId", _relationId)
         SetAttributeValue(currentElement, "Explicit", _explicit)
         SetAttributeValue(currentElement, "IsInherited", _isInherited)
@@ -131,13 +131,13 @@ Public Class ReplicationProfileSimple
         MyBase.New()
     End Sub
 
-    Public Sub New(ByVal xmlElement As Xml.XmlElement)
+    Public Sub New(ByVal xmlElement As System.Xml.XmlElement)
         Me.New()
         FromXml(xmlElement)
     End Sub
 
     Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
-        Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+        Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
         SetAttributeValue(currentElement, "id", Id)
         SetAttributeValue(currentElement, "Name", Name)
         ' CInt(True) is -1 in VB, so Abs turns True into 1 and False into 0.
@@ -185,7 +185,7 @@ Public Class ReplicationHour
 
     End Sub
 
-    Public Sub New(ByVal xmlElement As Xml.XmlElement)
+    Public Sub New(ByVal xmlElement As System.Xml.XmlElement)
         Me.New()
         FromXml(xmlElement)
     End Sub
@@ -205,7 +205,7 @@ Public Class ReplicationHour
     End Sub
 
     Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
-        Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+        Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
         ' Append returns the attribute it added, so its Value can be set in the same expression.
         currentElement.Attributes.Append(currentElement.OwnerDocument.CreateAttribute("ProfileId")).Value = ProfileId.ToString
         currentElement.Attributes.Append(currentElement.OwnerDocument.CreateAttribute("Hour")).Value = Hour.ToString
@@ -223,7 +223,7 @@ Public Class ReplicationHourArrayList
         MyBase.New()
     End Sub
 
-    Public Sub New(ByVal xmlElement As Xml.XmlElement)
+    Public Sub New(ByVal xmlElement As System.Xml.XmlElement)
         Me.New()
         FromXml(xmlElement)
     End Sub
@@ -240,7 +240,7 @@ Public Class ReplicationProfileSimpleArrayList
         MyBase.New()
     End Sub
 
-    Public Sub New(ByVal xmlElement As Xml.XmlElement)
+    Public Sub New(ByVal xmlElement As System.Xml.XmlElement)
         Me.New()
         FromXml(xmlElement)
     End Sub
@@ -255,7 +255,7 @@ Public Class ReplicationProfileRelationArrayList
         MyBase.New()
     End Sub
 
-    Public Sub New(ByVal xmlElement As Xml.XmlElement)
+    Public Sub New(ByVal xmlElement As System.Xml.XmlElement)
         Me.New()
         FromXml(xmlElement)
     End Sub

@@ -174,18 +174,18 @@ Namespace Objects
         Me._immediate = n.Value
       End If
       ' Hours
-      Me.Hours.FromXml(DirectCast(currentElement.SelectSingleNode(Me.Hours.GetType.Name), Xml.XmlElement))
+      Me.Hours.FromXml(DirectCast(currentElement.SelectSingleNode(Me.Hours.GetType.Name), System.Xml.XmlElement))
       ' Directions
-      Me.Directions.FromXml(DirectCast(currentElement.SelectSingleNode(Me.Directions.GetType.Name), Xml.XmlElement))
+      Me.Directions.FromXml(DirectCast(currentElement.SelectSingleNode(Me.Directions.GetType.Name), System.Xml.XmlElement))
       ' File Types
-      Me.FileTypes.FromXml(DirectCast(currentElement.SelectSingleNode(Me.FileTypes.GetType.Name), Xml.XmlElement))
+      Me.FileTypes.FromXml(DirectCast(currentElement.SelectSingleNode(Me.FileTypes.GetType.Name), System.Xml.XmlElement))
       ' Document Types
-      Me.DocumentTypes.FromXml(DirectCast(currentElement.SelectSingleNode(Me.DocumentTypes.GetType.Name), Xml.XmlElement))
+      Me.DocumentTypes.FromXml(DirectCast(currentElement.SelectSingleNode(Me.DocumentTypes.GetType.Name), System.Xml.XmlElement))
       ' Document Extensions
-      Me.DocumentExtensions.FromXml(DirectCast(currentElement.SelectSingleNode(Me.DocumentExtensions.GetType.Name), Xml.XmlElement))
+      Me.DocumentExtensions.FromXml(DirectCast(currentElement.SelectSingleNode(Me.DocumentExtensions.GetType.Name), System.Xml.XmlElement))
     End Sub
 
-    '''<summary>Returns the object as an <strong>Xml.XmlElement</strong></summary>
+    '''<summary>Returns the object as an <strong>System.Xml.XmlElement</strong></summary>
     '''<param name="parentElement">Parent node in the Xml Document</param>
     Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
       ' Child lists are appended in a fixed order after the attributes. FromXml finds them by

@@ -64,7 +64,7 @@ Public Class Role
 
     End Sub
 
-    Public Sub New(ByVal xmlElement As Xml.XmlElement)
+    Public Sub New(ByVal xmlElement As System.Xml.XmlElement)
         FromXml(xmlElement)
     End Sub
 
@@ -77,11 +77,11 @@ Public Class Role
         _RoleType = GetAttributeValueInteger(currentElement, "roletype")
         ' The child element is looked up by the runtime class name of Functions. If a subclass is
         ' assigned, the lookup uses that subclass's name.
-        Functions.FromXml(CType(currentElement.SelectSingleNode(Functions.GetType.Name), Xml.XmlElement))
+        Functions.FromXml(CType(currentElement.SelectSingleNode(Functions.GetType.Name), System.Xml.XmlElement))
     End Sub
 
     Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
-        Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+        Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
         SetAttributeValue(currentElement, "id", _Id)
         SetAttributeValue(currentElement, "name", _Name)
         SetAttributeValue(currentElement, "description", _Description)
@@ -104,7 +104,7 @@ Public Class RoleArrayList
         MyBase.New()
     End Sub
 
-    Public Sub New(ByVal xmlElement As Xml.XmlElement)
+    Public Sub New(ByVal xmlElement As System.Xml.XmlElement)
         FromXml(xmlElement)
     End Sub
 End Class

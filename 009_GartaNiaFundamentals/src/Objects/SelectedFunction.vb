@@ -27,7 +27,7 @@ Public Class SelectedFunction
     End Sub
 
     Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
-        Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+        Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
         SetAttributeValue(currentElement, "id", _id)
         Return currentElement
     End Function

@@ -13,7 +13,7 @@ Public Class Sequence
         MyBase.New()
     End Sub
 
-    Public Sub New(ByVal currentElement As Xml.XmlElement)
+    Public Sub New(ByVal currentElement As System.Xml.XmlElement)
         Me.New()
         FromXml(currentElement)
     End Sub
@@ -55,7 +55,7 @@ Public Class Sequence
     End Sub
 
     Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
-        Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+        Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
         SetAttributeValue(currentElement, "sequenceId", _SequenceId)
         SetAttributeValue(currentElement, "name", _Name)
         SetAttributeValue(currentElement, "continueLastYearSequence", _ContinueLastYearSequence)
@@ -71,7 +71,7 @@ Public Class SequenceArrayList
         MyBase.New()
     End Sub
 
-    Public Sub New(ByVal currentElement As Xml.XmlElement)
+    Public Sub New(ByVal currentElement As System.Xml.XmlElement)
         Me.New()
         FromXml(currentElement)
     End Sub

@@ -12,7 +12,7 @@ Public Class SequenceRelation
         MyBase.New()
     End Sub
 
-    Public Sub New(ByVal currentElement As Xml.XmlElement)
+    Public Sub New(ByVal currentElement As System.Xml.XmlElement)
         Me.New()
         FromXml(currentElement)
     End Sub
@@ -43,7 +43,7 @@ Public Class SequenceRelation
     End Sub
 
     Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
-        Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+        Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
         SetAttributeValue(currentElement, "RelationId", _RelationId)
         SetAttributeValue(currentElement, "SequenceId", _SequenceId)
         Return currentElement
@@ -59,7 +59,7 @@ Public Class SequenceRelationList
         MyBase.New()
     End Sub
 
-    Public Sub New(ByVal currentElement As Xml.XmlElement)
+    Public Sub New(ByVal currentElement As System.Xml.XmlElement)
         Me.New()
         FromXml(currentElement)
     End Sub

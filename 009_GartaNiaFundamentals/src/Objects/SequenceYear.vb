@@ -14,7 +14,7 @@ Public Class SequenceYear
         MyBase.New()
     End Sub
 
-    Public Sub New(ByVal currentElement As Xml.XmlElement)
+    Public Sub New(ByVal currentElement As System.Xml.XmlElement)
         Me.New()
         FromXml(currentElement)
     End Sub
@@ -82,7 +82,7 @@ Public Class SequenceYear
     End Sub
 
     Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
-        Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+        Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
         SetAttributeValue(currentElement, "SequenceYearId", _SequenceYearId)
         SetAttributeValue(currentElement, "SequenceId", _SequenceId)
         SetAttributeValue(currentElement, "Year", _Year)
@@ -100,7 +100,7 @@ Public Class SequenceYearList
         MyBase.New()
     End Sub
 
-    Public Sub New(ByVal currentElement As Xml.XmlElement)
+    Public Sub New(ByVal currentElement As System.Xml.XmlElement)
         Me.New()
         FromXml(currentElement)
     End Sub

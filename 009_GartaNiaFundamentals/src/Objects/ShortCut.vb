@@ -23,7 +23,7 @@ Public Class ShortCut
             _ShortCutId = Value
         End Set
     End Property
-    Public Sub New(ByVal currentElement As Xml.XmlElement)
+    Public Sub New(ByVal currentElement As System.Xml.XmlElement)
         Me.New()
         FromXml(currentElement)
     End Sub
@@ -84,7 +84,7 @@ Public Class ShortCut
     End Sub
 
     Public Overrides Function ToXML(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
-        Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+        Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
         SetAttributeValue(currentElement, "ShortCutId", _ShortCutId)
         SetAttributeValue(currentElement, "NodeId", _NodeId)
         SetAttributeValue(currentElement, "NodeType", _NodeType)
@@ -107,13 +107,13 @@ Public Class ShortCutList
     ''' Unlike the other lists, this does not call FromXml. Each child is turned into a subclass
     ''' chosen by its TableId attribute.
     ''' </summary>
-    Public Sub New(ByVal xmlElement As Xml.XmlElement)
+    Public Sub New(ByVal xmlElement As System.Xml.XmlElement)
         Me.New()
         If xmlElement.HasChildNodes AndAlso xmlElement.ChildNodes.Count <> 0 Then
             ' A non-element child throws InvalidCastException. So does a child without a TableId
             ' attribute, or one with a non-numeric TableId, which throws NullReferenceException or
             ' InvalidCastException instead.
-            For Each element As Xml.XmlElement In xmlElement.ChildNodes
+            For Each element As System.Xml.XmlElement In xmlElement.ChildNodes
                 Select Case CInt(element.Attributes.Item("TableId").Value)
 
 

@@ -1,13 +1,87 @@
+Imports System.Xml
+Imports GartaNia.Fundamentals.Enums
+
 Namespace Model.AddressBook
     ''' <summary>
-    ''' SKELETON
+    ''' AddressType record. Written from its callers and from the providers that load and save it
+    ''' (property names and types as those providers read and write them).
     ''' </summary>
     Public Class AddressType
         Inherits GartaNiaObject
 
+        Public Enum OutlookAddressType
+            None = 0
+            Alternative1 = 1
+            Alternative10 = 2
+            Alternative2 = 3
+            Alternative3 = 4
+            Alternative4 = 5
+            Alternative5 = 6
+            Alternative6 = 7
+            Alternative7 = 8
+            Alternative8 = 9
+            Alternative9 = 10
+            Business = 11
+            Home = 12
+            Other = 13
+            Work = 14
+        End Enum
+
+        Protected Sub New()
+            MyBase.New()
+        End Sub
+
         Public Sub New(ByVal provider As Provider)
             MyBase.New(provider)
         End Sub
+
+        Public Property AddressTypeId As Integer
+        Public Property Name As String
+        Public Property ShowOnCompany As Boolean
+        Public Property ShowOnPerson As Boolean
+        Public Property ShowOnUser As Boolean
+        Public Property Locked As Boolean
+        Public Property OutlookType As OutlookAddressType
+
+        Public Shared Function Create(ByVal provider As Provider) As AddressType
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return New AddressType(provider)
+        End Function
+
+        Public Overrides Function ToXml(ByVal parentElement As XmlElement) As XmlElement
+            Dim element As XmlElement = MyBase.ToXml(parentElement)
+            SetAttribute(element, "addressTypeId", AddressTypeId)
+            SetAttribute(element, "name", Name)
+            SetAttribute(element, "showOnCompany", ShowOnCompany)
+            SetAttribute(element, "showOnPerson", ShowOnPerson)
+            SetAttribute(element, "showOnUser", ShowOnUser)
+            SetAttribute(element, "locked", Locked)
+            SetAttribute(element, "outlookType", CInt(OutlookType))
+            Return element
+        End Function
+
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As XmlElement) As AddressType
+            If currentElement Is Nothing Then Throw New ArgumentNullException("currentElement")
+            Dim result As New AddressType(provider)
+            result.AddressTypeId = GetInteger(currentElement, "addressTypeId")
+            result.Name = GetString(currentElement, "name")
+            result.ShowOnCompany = GetBoolean(currentElement, "showOnCompany")
+            result.ShowOnPerson = GetBoolean(currentElement, "showOnPerson")
+            result.ShowOnUser = GetBoolean(currentElement, "showOnUser")
+            result.Locked = GetBoolean(currentElement, "locked")
+            result.OutlookType = CType(GetInteger(currentElement, "outlookType"), OutlookAddressType)
+            Return result
+        End Function
+
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal parentElement As XmlElement, ByVal name As String) As AddressType
+            Dim element As XmlElement = TryCast(parentElement.SelectSingleNode(name), XmlElement)
+            If element Is Nothing Then Return Nothing
+            Return FromXml(provider, TryCast(element.FirstChild, XmlElement))
+        End Function
+
+        Public Shared Function FromUserFriendlyXml(ByVal provider As Provider, ByVal currentElement As XmlElement, ByVal version As String) As AddressType
+            Return FromXml(provider, currentElement)
+        End Function
 
     End Class
 End Namespace

@@ -1309,7 +1309,7 @@ Namespace Model.AddressBook
             If (parentElement.HasChildNodes) Then
                 For Each childNode As System.Xml.XmlNode In parentElement.ChildNodes
                     If childNode.Name = name AndAlso childNode.FirstChild IsNot Nothing Then
-                        Dim childNodeAsElement As System.Xml.XmlElement = TryCast(childNode.FirstChild, Xml.XmlElement)
+                        Dim childNodeAsElement As System.Xml.XmlElement = TryCast(childNode.FirstChild, System.Xml.XmlElement)
                         If childNodeAsElement IsNot Nothing Then
                             Return FromXml(provider, childNodeAsElement)
                         End If
@@ -1494,7 +1494,7 @@ Namespace Model.AddressBook
             If (parentElement.HasChildNodes) Then
                 For Each childNode As System.Xml.XmlNode In parentElement.ChildNodes
                     If childNode.Name = name AndAlso childNode.FirstChild IsNot Nothing Then
-                        Dim childNodeAsElement As System.Xml.XmlElement = TryCast(childNode.FirstChild, Xml.XmlElement)
+                        Dim childNodeAsElement As System.Xml.XmlElement = TryCast(childNode.FirstChild, System.Xml.XmlElement)
                         If childNodeAsElement IsNot Nothing Then
                             Return FromXml_Basic(provider, childNodeAsElement)
                         End If
@@ -1596,8 +1596,8 @@ Namespace Model.AddressBook
         ''' </summary>
         Public Function PackExplorerColumnDescriptorResponse() As String
             Dim XmlDocument As New Xml.XmlDocument
-            Dim rootElement As Xml.XmlElement = XmlDocument.CreateElement("object")
-            Dim currentElement As Xml.XmlElement
+            Dim rootElement As System.Xml.XmlElement = XmlDocument.CreateElement("object")
+            Dim currentElement As System.Xml.XmlElement
             For Each oExplorerColumnDescriptorValue As KeyValuePair(Of Integer, String) In ExplorerColumnDescriptorResponse
                 currentElement = XmlDocument.CreateElement("ecdr")
                 With currentElement

@@ -47,14 +47,14 @@ Public Class ContactExclusion
         End Set
     End Property
 
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
         Dim element = MyBase.ToXml(parentElement)
         SetAttribute(element, "contactExclusionId", ContactExclusionId)
         SetAttribute(element, "name", Name)
         Return element
     End Function
 
-    Public Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As ContactExclusion
+    Public Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As ContactExclusion
         ' The element tag must equal the class name, "ContactExclusion", or an ArgumentException
         ' is raised before any attribute is read.
         If currentElement.Name <> GetType(ContactExclusion).Name Then Throw New ArgumentException(String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", GetType(ContactExclusion).Name, currentElement.Name))

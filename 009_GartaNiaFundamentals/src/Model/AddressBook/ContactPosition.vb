@@ -163,7 +163,7 @@ Public Class ContactPosition : Inherits Model.GartaNiaObject
         Return New ContactPosition(provider) With {.Position = Label.GetLabel("@General_EmptyBrackets", provider)}
     End Function
 
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
         Dim element = MyBase.ToXml(parentElement)
         SetAttribute(element, "contactPositionId", Me.ContactPositionId)
         SetAttribute(element, "position", Me.Position)
@@ -172,7 +172,7 @@ Public Class ContactPosition : Inherits Model.GartaNiaObject
         Return element
     End Function
 
-    Public Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As ContactPosition
+    Public Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As ContactPosition
         ' The element tag must equal the class name, "ContactPosition", or an ArgumentException is
         ' raised before any attribute is read.
         If currentElement.Name <> GetType(ContactPosition).Name Then Throw New ArgumentException(String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", GetType(ContactPosition).Name, currentElement.Name))

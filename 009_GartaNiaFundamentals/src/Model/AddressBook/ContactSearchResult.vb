@@ -67,7 +67,7 @@ Public Class ContactSearchResult
     End Function
 
 
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
         Dim element = MyBase.ToXml(parentElement)
         SetAttribute(element, "totalContactsInList", Me.TotalContactsInList)
         SetAttribute(element, "totalContactsInLetter", Me.TotalContactsInLetter)
@@ -84,7 +84,7 @@ Public Class ContactSearchResult
     ''' <summary>
     ''' No tag-name check is made here; the four counts are read from attributes by name.
     ''' </summary>
-    Public Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As ContactSearchResult
+    Public Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As ContactSearchResult
         Dim contactSearchResult As New ContactSearchResult(provider)
 
         ' Each count is read on its own and none is compared with the number of contacts read
@@ -105,7 +105,7 @@ Public Class ContactSearchResult
     ''' Writes the same attributes and child as ToXml, so version 1.0 is read back with the same
     ''' steps as FromXml.
     ''' </summary>
-    Protected Overrides Function ToUserFriendlyXmlVersion1_0(parentElement As Xml.XmlElement) As Xml.XmlElement
+    Protected Overrides Function ToUserFriendlyXmlVersion1_0(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
         Dim element = MyBase.ToXml(parentElement)
         SetAttribute(element, "totalContactsInList", Me.TotalContactsInList)
         SetAttribute(element, "totalContactsInLetter", Me.TotalContactsInLetter)
@@ -117,7 +117,7 @@ Public Class ContactSearchResult
         Return element
     End Function
 
-    Public Shared Function FromUserFriendlyXml(provider As Provider, currentElement As Xml.XmlElement, version As String) As ContactSearchResult
+    Public Shared Function FromUserFriendlyXml(provider As Provider, currentElement As System.Xml.XmlElement, version As String) As ContactSearchResult
         ' Only version "1.0" is understood; any other string, Nothing included, throws
         ' NotImplementedException.
         Select Case version
@@ -128,7 +128,7 @@ Public Class ContactSearchResult
         End Select
     End Function
 
-    Protected Shared Function FromUserFriendlyXmlVersion1_0(provider As Provider, currentElement As Xml.XmlElement) As ContactSearchResult
+    Protected Shared Function FromUserFriendlyXmlVersion1_0(provider As Provider, currentElement As System.Xml.XmlElement) As ContactSearchResult
         Dim contactSearchResult As New ContactSearchResult(provider)
 
         contactSearchResult.TotalContactsInList = GetInteger(currentElement, "totalContactsInList")

@@ -330,10 +330,10 @@ Namespace Model.AddressBook
 		''' <param name="parentElement">
 		''' The parent element.
 		''' </param>
-		Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
+		Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
 
 			' Create the element
-			Dim element As Xml.XmlElement = MyBase.ToXml(parentElement)
+			Dim element As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
 			' Add all properties
 			SetAttribute(element, "contactTypeId", ContactTypeId)
@@ -367,10 +367,10 @@ Namespace Model.AddressBook
 		''' <param name="parentElement">
 		''' The parent element.
 		''' </param>
-		Protected Overrides Function ToUserFriendlyXmlVersion1_0(parentElement As Xml.XmlElement) As Xml.XmlElement
+		Protected Overrides Function ToUserFriendlyXmlVersion1_0(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
 
 			' Create the element
-			Dim element As Xml.XmlElement = MyBase.ToXml(parentElement)
+			Dim element As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
 			' Add all properties
 			SetAttribute(element, "contactTypeId", ContactTypeId)
@@ -396,7 +396,7 @@ Namespace Model.AddressBook
 
 		End Function
 
-		Public Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As ContactType
+		Public Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As ContactType
 
 			' Ensure we are working with the correct node type
 			If (currentElement.Name <> GetType(ContactType).Name) Then
@@ -431,7 +431,7 @@ Namespace Model.AddressBook
 
 		End Function
 
-		Public Overloads Shared Function FromUserFriendlyXml(provider As Provider, currentElement As Xml.XmlElement, version As String) As ContactType
+		Public Overloads Shared Function FromUserFriendlyXml(provider As Provider, currentElement As System.Xml.XmlElement, version As String) As ContactType
 
 			Dim contactType As ContactType
 
@@ -447,7 +447,7 @@ Namespace Model.AddressBook
 			Return contactType
 		End Function
 
-		Protected Overloads Shared Function FromUserFriendlyXmlVersion1_0(provider As Provider, currentElement As Xml.XmlElement) As ContactType
+		Protected Overloads Shared Function FromUserFriendlyXmlVersion1_0(provider As Provider, currentElement As System.Xml.XmlElement) As ContactType
 
 			' Ensure we are working with the correct tag
 			If (currentElement.Name <> GetType(ContactType).Name) Then

@@ -139,8 +139,8 @@ Namespace Model.AddressBook
 			End Set
 		End Property
 
-		Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-			Dim element As Xml.XmlElement = MyBase.ToXml(parentElement)
+		Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+			Dim element As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
 			SetAttribute(element, "countryId", CountryId)
 			SetAttribute(element, "name", Name)
@@ -164,7 +164,7 @@ Namespace Model.AddressBook
 
 		End Function
 
-		Public Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As Country
+		Public Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As Country
 
 			' Ensure we are working with the correct node type
 			If (currentElement.Name <> GetType(Country).Name) Then

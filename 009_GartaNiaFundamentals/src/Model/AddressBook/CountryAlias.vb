@@ -83,9 +83,9 @@ Namespace Model.AddressBook
 			End Set
 		End Property
 
-		Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
+		Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
 
-			Dim element As Xml.XmlElement = MyBase.ToXml(parentElement)
+			Dim element As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
 			' Add the alias data to the XML element
 			SetAttribute(element, "countryId", CountryId)
@@ -97,7 +97,7 @@ Namespace Model.AddressBook
 
 		End Function
 
-		Public Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As CountryAlias
+		Public Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As CountryAlias
 
 			' Ensure we are working with the correct node type
 			If (currentElement.Name <> GetType(CountryAlias).Name) Then

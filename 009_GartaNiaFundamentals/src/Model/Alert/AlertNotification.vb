@@ -156,8 +156,8 @@ Namespace Model.Alert
         ''' </summary>
         Friend Overrides Sub PackXml()
             Dim xmlDoc As New Xml.XmlDocument
-            Dim xRootElement As Xml.XmlElement = xmlDoc.CreateElement("object")
-            Dim xUpgradeStatusElement As Xml.XmlElement = xRootElement.OwnerDocument.CreateElement(Me.GetType().Name)
+            Dim xRootElement As System.Xml.XmlElement = xmlDoc.CreateElement("object")
+            Dim xUpgradeStatusElement As System.Xml.XmlElement = xRootElement.OwnerDocument.CreateElement(Me.GetType().Name)
             xRootElement.AppendChild(xUpgradeStatusElement)
             xmlDoc.AppendChild(xRootElement)
 
@@ -187,20 +187,20 @@ Namespace Model.Alert
         ''' element, nothing is restored.
         ''' </summary>
         Friend Overrides Sub UnpackXml()
-            Dim xuxe As Xml.XmlElement
+            Dim xuxe As System.Xml.XmlElement
             Dim xmlDoc As New Xml.XmlDocument
-            Dim xRootElement As Xml.XmlElement
+            Dim xRootElement As System.Xml.XmlElement
 
             ' With no resolver, external entities and DTDs referenced in CustomData are not
             ' fetched.
             xmlDoc.XmlResolver = Nothing
             xmlDoc.LoadXml(Me.CustomData)
 
-            xRootElement = TryCast(xmlDoc.SelectSingleNode("object"), Xml.XmlElement)
+            xRootElement = TryCast(xmlDoc.SelectSingleNode("object"), System.Xml.XmlElement)
             If xRootElement IsNot Nothing AndAlso xRootElement.HasChildNodes AndAlso xRootElement.ChildNodes.Count > 0 Then
-                xuxe = TryCast(xRootElement.ChildNodes(CInt(0)), Xml.XmlElement)
+                xuxe = TryCast(xRootElement.ChildNodes(CInt(0)), System.Xml.XmlElement)
             Else
-                xuxe = TryCast(xmlDoc.SelectSingleNode("/*"), Xml.XmlElement)
+                xuxe = TryCast(xmlDoc.SelectSingleNode("/*"), System.Xml.XmlElement)
             End If
 
             If xuxe IsNot Nothing Then

@@ -68,14 +68,14 @@ Namespace Model.Alert
 
         Friend Overrides Sub PackXml()
             Dim xmlDoc As New Xml.XmlDocument
-            Dim xRootElement As Xml.XmlElement = xmlDoc.CreateElement("object")
-            Dim xUpgradeStatusElement As Xml.XmlElement = xRootElement.OwnerDocument.CreateElement(Me.GetType().Name)
+            Dim xRootElement As System.Xml.XmlElement = xmlDoc.CreateElement("object")
+            Dim xUpgradeStatusElement As System.Xml.XmlElement = xRootElement.OwnerDocument.CreateElement(Me.GetType().Name)
             xRootElement.AppendChild(xUpgradeStatusElement)
             xmlDoc.AppendChild(xRootElement)
 
             ' Each name becomes a documentElement child with a Name attribute, in list order. An
             ' empty list writes only the wrapper element.
-            Dim xDocumentElement As Xml.XmlElement = xmlDoc.CreateElement("documentElement")
+            Dim xDocumentElement As System.Xml.XmlElement = xmlDoc.CreateElement("documentElement")
             For Each s As String In DocumentsList
                 xDocumentElement = xmlDoc.CreateElement("documentElement")
                 xDocumentElement.SetAttribute("Name", s)
@@ -86,9 +86,9 @@ Namespace Model.Alert
         End Sub
 
         Friend Overrides Sub UnpackXml()
-            Dim xuxe As Xml.XmlElement
+            Dim xuxe As System.Xml.XmlElement
             Dim xmlDoc As New Xml.XmlDocument
-            Dim xRootElement As Xml.XmlElement
+            Dim xRootElement As System.Xml.XmlElement
 
             xmlDoc.XmlResolver = Nothing
             xmlDoc.LoadXml(Me.CustomData)

@@ -94,16 +94,16 @@ Namespace Model.Archiving
         ''' referenced, in that order. xmlDocument must not be Nothing. The element is only created
         ''' by xmlDocument and not attached, so the caller must append it.
         ''' </summary>
-        Public Function ToXmlElement(xmlDocument As Xml.XmlDocument) As Xml.XmlElement
-            Dim result As Xml.XmlElement = xmlDocument.CreateElement("foreignKey")
-            Dim nameElement As Xml.XmlElement = xmlDocument.CreateElement("name")
+        Public Function ToXmlElement(xmlDocument As Xml.XmlDocument) As System.Xml.XmlElement
+            Dim result As System.Xml.XmlElement = xmlDocument.CreateElement("foreignKey")
+            Dim nameElement As System.Xml.XmlElement = xmlDocument.CreateElement("name")
             nameElement.InnerText = Name
-            Dim referencedTableElement As Xml.XmlElement = xmlDocument.CreateElement("referencedTable")
+            Dim referencedTableElement As System.Xml.XmlElement = xmlDocument.CreateElement("referencedTable")
             referencedTableElement.InnerText = ReferencedTable
-            Dim referenceElement As Xml.XmlElement = xmlDocument.CreateElement("reference")
-            Dim columnElement As Xml.XmlElement = xmlDocument.CreateElement("column")
+            Dim referenceElement As System.Xml.XmlElement = xmlDocument.CreateElement("reference")
+            Dim columnElement As System.Xml.XmlElement = xmlDocument.CreateElement("column")
             columnElement.InnerText = Column
-            Dim referencedElement As Xml.XmlElement = xmlDocument.CreateElement("referenced")
+            Dim referencedElement As System.Xml.XmlElement = xmlDocument.CreateElement("referenced")
             referencedElement.InnerText = Referenced
             referenceElement.AppendChild(columnElement)
             referenceElement.AppendChild(referencedElement)

@@ -278,8 +278,8 @@ Namespace Model.Archiving
         ''' because XML attribute names are case-sensitive. Status and RootNodeType are written as
         ''' integers, so renumbering either enum changes the meaning of XML already stored.
         ''' </summary>
-        Public Overrides Function ToXml(ByVal parentElement As Xml.XmlElement) As Xml.XmlElement
-            Dim result As Xml.XmlElement = MyBase.ToXml(parentElement)
+        Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+            Dim result As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
             SetAttribute(result, "periodId", Me.PeriodId)
             SetAttribute(result, "startDate", Me.StartDate)
@@ -303,7 +303,7 @@ Namespace Model.Archiving
             Return result
         End Function
 
-        Public Shared Shadows Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As Period
+        Public Shared Shadows Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As Period
             ' Only an element named "Period" is accepted. Anything else throws ArgumentException
             ' before any attribute is read.
             If currentElement.Name <> GetType(Period).Name Then

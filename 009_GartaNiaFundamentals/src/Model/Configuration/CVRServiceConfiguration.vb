@@ -53,8 +53,8 @@ Namespace Model.Configuration
         Public Overrides Sub PackXml()
 
             Dim xmlDoc As Xml.XmlDocument
-            Dim xmlElement As Xml.XmlElement
-            Dim xmlChildElement As Xml.XmlElement
+            Dim xmlElement As System.Xml.XmlElement
+            Dim xmlChildElement As System.Xml.XmlElement
 
             xmlDoc = New Xml.XmlDocument
             xmlElement = xmlDoc.CreateElement("object")
@@ -75,19 +75,19 @@ Namespace Model.Configuration
         Public Overrides Sub UnPackXml()
 
             Dim xmlDoc As Xml.XmlDocument
-            Dim xmlRoot As Xml.XmlElement
-            Dim xmlChild As Xml.XmlElement
+            Dim xmlRoot As System.Xml.XmlElement
+            Dim xmlChild As System.Xml.XmlElement
 
             xmlDoc = New Xml.XmlDocument
             xmlDoc.LoadXml(Xml)
-            xmlRoot = TryCast(xmlDoc.SelectSingleNode("object"), Xml.XmlElement)
+            xmlRoot = TryCast(xmlDoc.SelectSingleNode("object"), System.Xml.XmlElement)
 
             ' The expected shape is an object root with one child. Without an object root, the
             ' document element itself is read.
             If Not xmlRoot Is Nothing AndAlso xmlRoot.HasChildNodes AndAlso xmlRoot.ChildNodes.Count > 0 Then
-                xmlChild = TryCast(xmlRoot.ChildNodes.Item(0), Xml.XmlElement)
+                xmlChild = TryCast(xmlRoot.ChildNodes.Item(0), System.Xml.XmlElement)
             Else
-                xmlChild = TryCast(xmlDoc.SelectSingleNode("/*"), Xml.XmlElement)
+                xmlChild = TryCast(xmlDoc.SelectSingleNode("/*"), System.Xml.XmlElement)
             End If
 
             If Not xmlChild Is Nothing Then

@@ -64,10 +64,10 @@ Namespace Model.Configuration
         ''' </summary>
         Public Overrides Sub PackXml()
             Dim xmlDocument As New Xml.XmlDocument
-            Dim rootXmlElement As Xml.XmlElement = xmlDocument.CreateElement("object")
+            Dim rootXmlElement As System.Xml.XmlElement = xmlDocument.CreateElement("object")
             ' Uses the runtime type name, so renaming the class changes the element written.
             ' UnPackXml reads the first child whatever its name.
-            Dim xmlElement As Xml.XmlElement = rootXmlElement.OwnerDocument.CreateElement(Me.GetType().Name)
+            Dim xmlElement As System.Xml.XmlElement = rootXmlElement.OwnerDocument.CreateElement(Me.GetType().Name)
             rootXmlElement.AppendChild(xmlElement)
             xmlDocument.AppendChild(rootXmlElement)
 
@@ -93,18 +93,18 @@ Namespace Model.Configuration
             doc.LoadXml(Me.Xml)
             ' "object" is the wrapper root that PackXml writes. It matches only when the document
             ' element has exactly that name.
-            Dim parentXmlElement As Xml.XmlElement = TryCast(doc.SelectSingleNode("object"), Xml.XmlElement)
-            Dim xmlElement As Xml.XmlElement
+            Dim parentXmlElement As System.Xml.XmlElement = TryCast(doc.SelectSingleNode("object"), System.Xml.XmlElement)
+            Dim xmlElement As System.Xml.XmlElement
             ' The settings element is the wrapper's first child. Its name is not checked, so XML
             ' written under a different class name still loads.
             If Not parentXmlElement Is Nothing AndAlso parentXmlElement.HasChildNodes AndAlso parentXmlElement.ChildNodes.Count > 0 Then
                 ' If the first child node is not an element (a comment, for instance), the cast
                 ' yields Nothing and every value stays as it was.
-                xmlElement = TryCast(parentXmlElement.ChildNodes(0), Xml.XmlElement)
+                xmlElement = TryCast(parentXmlElement.ChildNodes(0), System.Xml.XmlElement)
             Else
                 ' Without the wrapper, or with an empty wrapper, the document element itself is
                 ' read. A bare element carrying the attributes therefore also loads.
-                xmlElement = TryCast(doc.SelectSingleNode("/*"), Xml.XmlElement)
+                xmlElement = TryCast(doc.SelectSingleNode("/*"), System.Xml.XmlElement)
             End If
 
             ' When no element was found, the method returns with all values unchanged.
@@ -161,8 +161,8 @@ Namespace Model.Configuration
         ''' </summary>
         Public Overrides Sub PackXml()
             Dim xmlDocument As New Xml.XmlDocument
-            Dim rootXmlElement As Xml.XmlElement = xmlDocument.CreateElement("object")
-            Dim xmlElement As Xml.XmlElement = rootXmlElement.OwnerDocument.CreateElement(Me.GetType().Name)
+            Dim rootXmlElement As System.Xml.XmlElement = xmlDocument.CreateElement("object")
+            Dim xmlElement As System.Xml.XmlElement = rootXmlElement.OwnerDocument.CreateElement(Me.GetType().Name)
             rootXmlElement.AppendChild(xmlElement)
             xmlDocument.AppendChild(rootXmlElement)
 
@@ -180,12 +180,12 @@ Namespace Model.Configuration
 
             Dim doc As New Xml.XmlDocument
             doc.LoadXml(Me.Xml)
-            Dim parentXmlElement As Xml.XmlElement = TryCast(doc.SelectSingleNode("object"), Xml.XmlElement)
-            Dim xmlElement As Xml.XmlElement
+            Dim parentXmlElement As System.Xml.XmlElement = TryCast(doc.SelectSingleNode("object"), System.Xml.XmlElement)
+            Dim xmlElement As System.Xml.XmlElement
             If Not parentXmlElement Is Nothing AndAlso parentXmlElement.HasChildNodes AndAlso parentXmlElement.ChildNodes.Count > 0 Then
-                xmlElement = TryCast(parentXmlElement.ChildNodes(0), Xml.XmlElement)
+                xmlElement = TryCast(parentXmlElement.ChildNodes(0), System.Xml.XmlElement)
             Else
-                xmlElement = TryCast(doc.SelectSingleNode("/*"), Xml.XmlElement)
+                xmlElement = TryCast(doc.SelectSingleNode("/*"), System.Xml.XmlElement)
             End If
 
             If Not xmlElement Is Nothing Then
@@ -272,8 +272,8 @@ Namespace Model.Configuration
         ''' </summary>
         Public Overrides Sub PackXml()
             Dim xmlDocument As New Xml.XmlDocument
-            Dim rootXmlElement As Xml.XmlElement = xmlDocument.CreateElement("object")
-            Dim xmlElement As Xml.XmlElement = rootXmlElement.OwnerDocument.CreateElement(Me.GetType().Name)
+            Dim rootXmlElement As System.Xml.XmlElement = xmlDocument.CreateElement("object")
+            Dim xmlElement As System.Xml.XmlElement = rootXmlElement.OwnerDocument.CreateElement(Me.GetType().Name)
             rootXmlElement.AppendChild(xmlElement)
             xmlDocument.AppendChild(rootXmlElement)
 
@@ -293,12 +293,12 @@ Namespace Model.Configuration
 
             Dim doc As New Xml.XmlDocument
             doc.LoadXml(Me.Xml)
-            Dim parentXmlElement As Xml.XmlElement = TryCast(doc.SelectSingleNode("object"), Xml.XmlElement)
-            Dim xmlElement As Xml.XmlElement
+            Dim parentXmlElement As System.Xml.XmlElement = TryCast(doc.SelectSingleNode("object"), System.Xml.XmlElement)
+            Dim xmlElement As System.Xml.XmlElement
             If Not parentXmlElement Is Nothing AndAlso parentXmlElement.HasChildNodes AndAlso parentXmlElement.ChildNodes.Count > 0 Then
-                xmlElement = TryCast(parentXmlElement.ChildNodes(0), Xml.XmlElement)
+                xmlElement = TryCast(parentXmlElement.ChildNodes(0), System.Xml.XmlElement)
             Else
-                xmlElement = TryCast(doc.SelectSingleNode("/*"), Xml.XmlElement)
+                xmlElement = TryCast(doc.SelectSingleNode("/*"), System.Xml.XmlElement)
             End If
 
             If Not xmlElement Is Nothing Then
@@ -370,8 +370,8 @@ Namespace Model.Configuration
         ''' </summary>
         Public Overrides Sub PackXml()
             Dim xmlDocument As New Xml.XmlDocument
-            Dim rootXmlElement As Xml.XmlElement = xmlDocument.CreateElement("object")
-            Dim xmlElement As Xml.XmlElement = rootXmlElement.OwnerDocument.CreateElement(Me.GetType().Name)
+            Dim rootXmlElement As System.Xml.XmlElement = xmlDocument.CreateElement("object")
+            Dim xmlElement As System.Xml.XmlElement = rootXmlElement.OwnerDocument.CreateElement(Me.GetType().Name)
             rootXmlElement.AppendChild(xmlElement)
             xmlDocument.AppendChild(rootXmlElement)
 
@@ -388,12 +388,12 @@ Namespace Model.Configuration
 
             Dim doc As New Xml.XmlDocument
             doc.LoadXml(Me.Xml)
-            Dim parentXmlElement As Xml.XmlElement = TryCast(doc.SelectSingleNode("object"), Xml.XmlElement)
-            Dim xmlElement As Xml.XmlElement
+            Dim parentXmlElement As System.Xml.XmlElement = TryCast(doc.SelectSingleNode("object"), System.Xml.XmlElement)
+            Dim xmlElement As System.Xml.XmlElement
             If Not parentXmlElement Is Nothing AndAlso parentXmlElement.HasChildNodes AndAlso parentXmlElement.ChildNodes.Count > 0 Then
-                xmlElement = TryCast(parentXmlElement.ChildNodes(0), Xml.XmlElement)
+                xmlElement = TryCast(parentXmlElement.ChildNodes(0), System.Xml.XmlElement)
             Else
-                xmlElement = TryCast(doc.SelectSingleNode("/*"), Xml.XmlElement)
+                xmlElement = TryCast(doc.SelectSingleNode("/*"), System.Xml.XmlElement)
             End If
 
             If Not xmlElement Is Nothing Then
@@ -459,8 +459,8 @@ Namespace Model.Configuration
         ''' </summary>
         Public Overrides Sub PackXml()
             Dim xmlDocument As New Xml.XmlDocument
-            Dim rootXmlElement As Xml.XmlElement = xmlDocument.CreateElement("object")
-            Dim xmlElement As Xml.XmlElement = rootXmlElement.OwnerDocument.CreateElement(Me.GetType().Name)
+            Dim rootXmlElement As System.Xml.XmlElement = xmlDocument.CreateElement("object")
+            Dim xmlElement As System.Xml.XmlElement = rootXmlElement.OwnerDocument.CreateElement(Me.GetType().Name)
             rootXmlElement.AppendChild(xmlElement)
             xmlDocument.AppendChild(rootXmlElement)
 
@@ -477,12 +477,12 @@ Namespace Model.Configuration
 
             Dim doc As New Xml.XmlDocument
             doc.LoadXml(Me.Xml)
-            Dim parentXmlElement As Xml.XmlElement = TryCast(doc.SelectSingleNode("object"), Xml.XmlElement)
-            Dim xmlElement As Xml.XmlElement
+            Dim parentXmlElement As System.Xml.XmlElement = TryCast(doc.SelectSingleNode("object"), System.Xml.XmlElement)
+            Dim xmlElement As System.Xml.XmlElement
             If Not parentXmlElement Is Nothing AndAlso parentXmlElement.HasChildNodes AndAlso parentXmlElement.ChildNodes.Count > 0 Then
-                xmlElement = TryCast(parentXmlElement.ChildNodes(0), Xml.XmlElement)
+                xmlElement = TryCast(parentXmlElement.ChildNodes(0), System.Xml.XmlElement)
             Else
-                xmlElement = TryCast(doc.SelectSingleNode("/*"), Xml.XmlElement)
+                xmlElement = TryCast(doc.SelectSingleNode("/*"), System.Xml.XmlElement)
             End If
 
             If Not xmlElement Is Nothing Then
@@ -567,8 +567,8 @@ Namespace Model.Configuration
         ''' </summary>
         Public Overrides Sub PackXml()
             Dim xmlDocument As New Xml.XmlDocument
-            Dim rootXmlElement As Xml.XmlElement = xmlDocument.CreateElement("object")
-            Dim xmlElement As Xml.XmlElement = rootXmlElement.OwnerDocument.CreateElement(Me.GetType().Name)
+            Dim rootXmlElement As System.Xml.XmlElement = xmlDocument.CreateElement("object")
+            Dim xmlElement As System.Xml.XmlElement = rootXmlElement.OwnerDocument.CreateElement(Me.GetType().Name)
             rootXmlElement.AppendChild(xmlElement)
             xmlDocument.AppendChild(rootXmlElement)
 
@@ -587,12 +587,12 @@ Namespace Model.Configuration
 
             Dim doc As New Xml.XmlDocument
             doc.LoadXml(Me.Xml)
-            Dim parentXmlElement As Xml.XmlElement = TryCast(doc.SelectSingleNode("object"), Xml.XmlElement)
-            Dim xmlElement As Xml.XmlElement
+            Dim parentXmlElement As System.Xml.XmlElement = TryCast(doc.SelectSingleNode("object"), System.Xml.XmlElement)
+            Dim xmlElement As System.Xml.XmlElement
             If Not parentXmlElement Is Nothing AndAlso parentXmlElement.HasChildNodes AndAlso parentXmlElement.ChildNodes.Count > 0 Then
-                xmlElement = TryCast(parentXmlElement.ChildNodes(0), Xml.XmlElement)
+                xmlElement = TryCast(parentXmlElement.ChildNodes(0), System.Xml.XmlElement)
             Else
-                xmlElement = TryCast(doc.SelectSingleNode("/*"), Xml.XmlElement)
+                xmlElement = TryCast(doc.SelectSingleNode("/*"), System.Xml.XmlElement)
             End If
 
             If Not xmlElement Is Nothing Then
@@ -666,8 +666,8 @@ Namespace Model.Configuration
         ''' </summary>
         Public Overrides Sub PackXml()
             Dim xmlDocument As New Xml.XmlDocument
-            Dim rootXmlElement As Xml.XmlElement = xmlDocument.CreateElement("object")
-            Dim xmlElement As Xml.XmlElement = rootXmlElement.OwnerDocument.CreateElement(Me.GetType().Name)
+            Dim rootXmlElement As System.Xml.XmlElement = xmlDocument.CreateElement("object")
+            Dim xmlElement As System.Xml.XmlElement = rootXmlElement.OwnerDocument.CreateElement(Me.GetType().Name)
             rootXmlElement.AppendChild(xmlElement)
             xmlDocument.AppendChild(rootXmlElement)
 
@@ -684,12 +684,12 @@ Namespace Model.Configuration
 
             Dim doc As New Xml.XmlDocument
             doc.LoadXml(Me.Xml)
-            Dim parentXmlElement As Xml.XmlElement = TryCast(doc.SelectSingleNode("object"), Xml.XmlElement)
-            Dim xmlElement As Xml.XmlElement
+            Dim parentXmlElement As System.Xml.XmlElement = TryCast(doc.SelectSingleNode("object"), System.Xml.XmlElement)
+            Dim xmlElement As System.Xml.XmlElement
             If Not parentXmlElement Is Nothing AndAlso parentXmlElement.HasChildNodes AndAlso parentXmlElement.ChildNodes.Count > 0 Then
-                xmlElement = TryCast(parentXmlElement.ChildNodes(0), Xml.XmlElement)
+                xmlElement = TryCast(parentXmlElement.ChildNodes(0), System.Xml.XmlElement)
             Else
-                xmlElement = TryCast(doc.SelectSingleNode("/*"), Xml.XmlElement)
+                xmlElement = TryCast(doc.SelectSingleNode("/*"), System.Xml.XmlElement)
             End If
 
             If Not xmlElement Is Nothing Then
@@ -764,8 +764,8 @@ Namespace Model.Configuration
         ''' </summary>
         Public Overrides Sub PackXml()
             Dim xmlDocument As New Xml.XmlDocument
-            Dim rootXmlElement As Xml.XmlElement = xmlDocument.CreateElement("object")
-            Dim xmlElement As Xml.XmlElement = rootXmlElement.OwnerDocument.CreateElement(Me.GetType().Name)
+            Dim rootXmlElement As System.Xml.XmlElement = xmlDocument.CreateElement("object")
+            Dim xmlElement As System.Xml.XmlElement = rootXmlElement.OwnerDocument.CreateElement(Me.GetType().Name)
             rootXmlElement.AppendChild(xmlElement)
             xmlDocument.AppendChild(rootXmlElement)
 
@@ -785,12 +785,12 @@ Namespace Model.Configuration
 
             Dim doc As New Xml.XmlDocument
             doc.LoadXml(Me.Xml)
-            Dim parentXmlElement As Xml.XmlElement = TryCast(doc.SelectSingleNode("object"), Xml.XmlElement)
-            Dim xmlElement As Xml.XmlElement
+            Dim parentXmlElement As System.Xml.XmlElement = TryCast(doc.SelectSingleNode("object"), System.Xml.XmlElement)
+            Dim xmlElement As System.Xml.XmlElement
             If Not parentXmlElement Is Nothing AndAlso parentXmlElement.HasChildNodes AndAlso parentXmlElement.ChildNodes.Count > 0 Then
-                xmlElement = TryCast(parentXmlElement.ChildNodes(0), Xml.XmlElement)
+                xmlElement = TryCast(parentXmlElement.ChildNodes(0), System.Xml.XmlElement)
             Else
-                xmlElement = TryCast(doc.SelectSingleNode("/*"), Xml.XmlElement)
+                xmlElement = TryCast(doc.SelectSingleNode("/*"), System.Xml.XmlElement)
             End If
 
             If Not xmlElement Is Nothing Then
@@ -904,8 +904,8 @@ Namespace Model.Configuration
         ''' </summary>
         Public Overrides Sub PackXml()
             Dim xmlDocument As New Xml.XmlDocument
-            Dim rootXmlElement As Xml.XmlElement = xmlDocument.CreateElement("object")
-            Dim xmlElement As Xml.XmlElement = rootXmlElement.OwnerDocument.CreateElement(Me.GetType().Name)
+            Dim rootXmlElement As System.Xml.XmlElement = xmlDocument.CreateElement("object")
+            Dim xmlElement As System.Xml.XmlElement = rootXmlElement.OwnerDocument.CreateElement(Me.GetType().Name)
             rootXmlElement.AppendChild(xmlElement)
             xmlDocument.AppendChild(rootXmlElement)
 
@@ -926,12 +926,12 @@ Namespace Model.Configuration
 
             Dim doc As New Xml.XmlDocument
             doc.LoadXml(Me.Xml)
-            Dim parentXmlElement As Xml.XmlElement = TryCast(doc.SelectSingleNode("object"), Xml.XmlElement)
-            Dim xmlElement As Xml.XmlElement
+            Dim parentXmlElement As System.Xml.XmlElement = TryCast(doc.SelectSingleNode("object"), System.Xml.XmlElement)
+            Dim xmlElement As System.Xml.XmlElement
             If Not parentXmlElement Is Nothing AndAlso parentXmlElement.HasChildNodes AndAlso parentXmlElement.ChildNodes.Count > 0 Then
-                xmlElement = TryCast(parentXmlElement.ChildNodes(0), Xml.XmlElement)
+                xmlElement = TryCast(parentXmlElement.ChildNodes(0), System.Xml.XmlElement)
             Else
-                xmlElement = TryCast(doc.SelectSingleNode("/*"), Xml.XmlElement)
+                xmlElement = TryCast(doc.SelectSingleNode("/*"), System.Xml.XmlElement)
             End If
 
             If Not xmlElement Is Nothing Then
@@ -1063,8 +1063,8 @@ Namespace Model.Configuration
         ''' </summary>
         Public Overrides Sub PackXml()
             Dim xmlDocument As New Xml.XmlDocument
-            Dim rootXmlElement As Xml.XmlElement = xmlDocument.CreateElement("object")
-            Dim xmlElement As Xml.XmlElement = rootXmlElement.OwnerDocument.CreateElement(Me.GetType().Name)
+            Dim rootXmlElement As System.Xml.XmlElement = xmlDocument.CreateElement("object")
+            Dim xmlElement As System.Xml.XmlElement = rootXmlElement.OwnerDocument.CreateElement(Me.GetType().Name)
             rootXmlElement.AppendChild(xmlElement)
             xmlDocument.AppendChild(rootXmlElement)
 
@@ -1085,12 +1085,12 @@ Namespace Model.Configuration
 
             Dim doc As New Xml.XmlDocument
             doc.LoadXml(Me.Xml)
-            Dim parentXmlElement As Xml.XmlElement = TryCast(doc.SelectSingleNode("object"), Xml.XmlElement)
-            Dim xmlElement As Xml.XmlElement
+            Dim parentXmlElement As System.Xml.XmlElement = TryCast(doc.SelectSingleNode("object"), System.Xml.XmlElement)
+            Dim xmlElement As System.Xml.XmlElement
             If Not parentXmlElement Is Nothing AndAlso parentXmlElement.HasChildNodes AndAlso parentXmlElement.ChildNodes.Count > 0 Then
-                xmlElement = TryCast(parentXmlElement.ChildNodes(0), Xml.XmlElement)
+                xmlElement = TryCast(parentXmlElement.ChildNodes(0), System.Xml.XmlElement)
             Else
-                xmlElement = TryCast(doc.SelectSingleNode("/*"), Xml.XmlElement)
+                xmlElement = TryCast(doc.SelectSingleNode("/*"), System.Xml.XmlElement)
             End If
 
             If Not xmlElement Is Nothing Then
@@ -1179,8 +1179,8 @@ Namespace Model.Configuration
         ''' </summary>
         Public Overrides Sub PackXml()
             Dim xmlDocument As New Xml.XmlDocument
-            Dim rootXmlElement As Xml.XmlElement = xmlDocument.CreateElement("object")
-            Dim xmlElement As Xml.XmlElement = rootXmlElement.OwnerDocument.CreateElement(Me.GetType().Name)
+            Dim rootXmlElement As System.Xml.XmlElement = xmlDocument.CreateElement("object")
+            Dim xmlElement As System.Xml.XmlElement = rootXmlElement.OwnerDocument.CreateElement(Me.GetType().Name)
             rootXmlElement.AppendChild(xmlElement)
             xmlDocument.AppendChild(rootXmlElement)
 
@@ -1198,12 +1198,12 @@ Namespace Model.Configuration
 
             Dim doc As New Xml.XmlDocument
             doc.LoadXml(Me.Xml)
-            Dim parentXmlElement As Xml.XmlElement = TryCast(doc.SelectSingleNode("object"), Xml.XmlElement)
-            Dim xmlElement As Xml.XmlElement
+            Dim parentXmlElement As System.Xml.XmlElement = TryCast(doc.SelectSingleNode("object"), System.Xml.XmlElement)
+            Dim xmlElement As System.Xml.XmlElement
             If Not parentXmlElement Is Nothing AndAlso parentXmlElement.HasChildNodes AndAlso parentXmlElement.ChildNodes.Count > 0 Then
-                xmlElement = TryCast(parentXmlElement.ChildNodes(0), Xml.XmlElement)
+                xmlElement = TryCast(parentXmlElement.ChildNodes(0), System.Xml.XmlElement)
             Else
-                xmlElement = TryCast(doc.SelectSingleNode("/*"), Xml.XmlElement)
+                xmlElement = TryCast(doc.SelectSingleNode("/*"), System.Xml.XmlElement)
             End If
 
             If Not xmlElement Is Nothing Then

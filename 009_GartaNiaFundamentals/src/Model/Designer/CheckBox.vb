@@ -22,7 +22,7 @@ Public Class CheckBox : Inherits XamlControl : Implements ISuperGridCellBinding
         Return thisElement
     End Function
 
-    Public Shared Shadows Function FromXml(ByVal provider As Provider, ByVal currentElement As Xml.XmlElement) As CheckBox
+    Public Shared Shadows Function FromXml(ByVal provider As Provider, ByVal currentElement As System.Xml.XmlElement) As CheckBox
         ' The element name must match the class name, which is also the TagName value. Renaming
         ' either one breaks loading of saved designs.
         If Not (currentElement.Name = GetType(CheckBox).Name) Then

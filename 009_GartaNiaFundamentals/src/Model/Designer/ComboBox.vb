@@ -22,7 +22,7 @@ Public Class ComboBox : Inherits XamlControl : Implements ISuperGridCellBinding
         Return thisElement
     End Function
 
-    Public Shared Shadows Function FromXml(ByVal provider As Provider, ByVal currentElement As Xml.XmlElement) As ComboBox
+    Public Shared Shadows Function FromXml(ByVal provider As Provider, ByVal currentElement As System.Xml.XmlElement) As ComboBox
         If Not (currentElement.Name = GetType(ComboBox).Name) Then
             Throw New ArgumentException($"The tag name of the current element in the XML is not correct. Expected: {GetType(ComboBox).Name}. Was {currentElement.Name}.")
         End If

@@ -34,7 +34,7 @@ Public Class ContactSelector : Inherits XamlControl
         Return thisElement
     End Function
 
-    Public Shared Shadows Function FromXml(ByVal provider As Provider, ByVal currentElement As Xml.XmlElement) As ContactSelector
+    Public Shared Shadows Function FromXml(ByVal provider As Provider, ByVal currentElement As System.Xml.XmlElement) As ContactSelector
         ' The element name must match the class name, which is also the TagName value.
         If Not (currentElement.Name = GetType(ContactSelector).Name) Then
             Throw New ArgumentException($"The tag name of the current element in the XML is not correct. Expected: {GetType(ContactSelector).Name}. Was {currentElement.Name}.")

@@ -75,7 +75,7 @@ Namespace Model.Designer
         End Sub
 
         Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
-            Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+            Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
             Me.BaseToXml(currentElement)
 

@@ -41,7 +41,7 @@ Public Class [Double]
     ''' pattern, minValue and maxValue are always written and always read back. The other attributes
     ''' are read only when present, so XML that lacks them keeps the defaults set on the fields.
     ''' </summary>
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
         Dim element = MyBase.ToXml(parentElement)
         BaseToXml(element)
         SetAttribute(element, "pattern", Pattern)
@@ -63,7 +63,7 @@ Public Class [Double]
     ''' The element name must equal the class name ("Double"), otherwise an ArgumentException is
     ''' thrown. Base attributes are read before the field's own attributes.
     ''' </summary>
-    Public Shared Shadows Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As [Double]
+    Public Shared Shadows Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As [Double]
         If (currentElement.Name <> GetType([Double]).Name) Then
             Throw New ArgumentException(String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", GetType([Double]).Name, currentElement.Name))
         End If

@@ -27,7 +27,7 @@ Public Class ExternalLookup
     ''' The relation type is written as its integer code, not the label, so saved XML does not
     ''' depend on the language.
     ''' </summary>
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
         Dim element = MyBase.ToXml(parentElement)
         BaseToXml(element)
         SetAttribute(element, "relationType", RelationType)
@@ -39,7 +39,7 @@ Public Class ExternalLookup
     ''' The element name must equal "ExternalLookup". A missing attribute leaves the default:
     ''' relation none, RelatedTo Nothing, adding rows not allowed.
     ''' </summary>
-    Public Shared Shadows Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As ExternalLookup
+    Public Shared Shadows Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As ExternalLookup
         If (currentElement.Name <> GetType(ExternalLookup).Name) Then
             Throw New ArgumentException(String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", GetType(ExternalLookup).Name, currentElement.Name))
         End If

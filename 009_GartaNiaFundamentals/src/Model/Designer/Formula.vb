@@ -51,7 +51,7 @@ Public Class Formula
         MyBase.New(provider)
     End Sub
 
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
         Dim element = MyBase.ToXml(parentElement)
         BaseToXml(element)
         SetAttribute(element, "mathExpression", MathExpression)
@@ -63,7 +63,7 @@ Public Class Formula
     ''' The element name must equal "Formula", otherwise an ArgumentException is thrown.
     ''' mathExpression and pattern are read whether or not they are present.
     ''' </summary>
-    Public Shared Shadows Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As Formula
+    Public Shared Shadows Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As Formula
         If (currentElement.Name <> GetType(Formula).Name) Then
             Throw New ArgumentException(String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", GetType(Formula).Name, currentElement.Name))
         End If

@@ -28,8 +28,8 @@ Namespace Model.Designer
         ''' The base writes the element first and BaseToXml adds the shared attributes. Only then
         ''' are the picker settings added, so the same element carries all of them.
         ''' </summary>
-        Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-            Dim element As Xml.XmlElement = MyBase.ToXml(parentElement)
+        Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+            Dim element As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
             BaseToXml(element)
 
@@ -50,7 +50,7 @@ Namespace Model.Designer
         ''' The element name must equal the class name, or ArgumentException is thrown. Any
         ''' attribute that is absent leaves the constructor default in place.
         ''' </summary>
-        Public Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As GroupPicker
+        Public Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As GroupPicker
             If currentElement.Name = GetType(GroupPicker).Name Then
                 Dim Control As New GroupPicker(provider)
                 XamlControl.BaseFromXml(provider, currentElement, Control)

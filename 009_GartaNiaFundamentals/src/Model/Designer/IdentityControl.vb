@@ -18,8 +18,8 @@ Namespace Model.Designer
 
 #Region " Xml "
 
-        Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-            Dim element As Xml.XmlElement = MyBase.ToXml(parentElement)
+        Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+            Dim element As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
             BaseToXml(element)
 
@@ -37,7 +37,7 @@ Namespace Model.Designer
         ''' The element name must equal the class name, or ArgumentException is thrown. Missing
         ''' attributes keep the defaults: FixTo 0, DefaultType 1 and an empty pattern.
         ''' </summary>
-        Public Overloads Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As IdentityControl
+        Public Overloads Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As IdentityControl
             If currentElement.Name = GetType(IdentityControl).Name Then
                 Dim Control As New IdentityControl(provider)
                 XamlControl.BaseFromXml(provider, currentElement, Control)

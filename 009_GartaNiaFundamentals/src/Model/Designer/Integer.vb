@@ -20,8 +20,8 @@ Namespace Model.Designer
 
 #Region " Xml "
 
-        Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-            Dim element As Xml.XmlElement = MyBase.ToXml(parentElement)
+        Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+            Dim element As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
             BaseToXml(element)
 
@@ -39,7 +39,7 @@ Namespace Model.Designer
         ''' minValue and maxValue are read with no HasAttribute check, while the default value and
         ''' calculator flag are optional.
         ''' </summary>
-        Public Overloads Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As [Integer]
+        Public Overloads Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As [Integer]
             If currentElement.Name = GetType([Integer]).Name Then
                 Dim Control As New [Integer](provider)
                 XamlControl.BaseFromXml(provider, currentElement, Control)

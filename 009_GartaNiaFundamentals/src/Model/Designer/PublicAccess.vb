@@ -21,8 +21,8 @@ Namespace Model.Designer
     ''' Base attributes go on first. Only DefaultValue is then added, so DefaultValueString is not
     ''' written to the XML.
     ''' </summary>
-    Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-      Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+    Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+      Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
       BaseToXml(currentElement)
 
       SetAttribute(currentElement, PROPERTYNAME_DEFAULTVALUE, Me.DefaultValue)
@@ -34,7 +34,7 @@ Namespace Model.Designer
     ''' The element name must equal the class name, or an ArgumentException is thrown. Base
     ''' attributes are read before the default.
     ''' </summary>
-    Public Shared Shadows Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As PublicAccess
+    Public Shared Shadows Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As PublicAccess
       If (currentElement.Name <> GetType(PublicAccess).Name) Then
         Dim message As String = String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", GetType(PublicAccess).Name, currentElement.Name)
         Throw New ArgumentException(message)

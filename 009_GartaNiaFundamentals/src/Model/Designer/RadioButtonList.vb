@@ -20,8 +20,8 @@ Namespace Model.Designer
     ''' <summary>
     ''' Only DefaultValue is added after the base attributes. DefaultValueString is not saved.
     ''' </summary>
-    Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-      Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+    Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+      Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
       BaseToXml(currentElement)
 
       SetAttribute(currentElement, PROPERTYNAME_DEFAULTVALUE, Me.DefaultValue)
@@ -33,7 +33,7 @@ Namespace Model.Designer
     ''' The element name checked here is the type name "RadioButtonList", not the TagName value
     ''' "RadioButton".
     ''' </summary>
-    Public Shared Shadows Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As RadioButtonList
+    Public Shared Shadows Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As RadioButtonList
       If (currentElement.Name <> GetType(RadioButtonList).Name) Then
         Dim message As String = String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", GetType(RadioButtonList).Name, currentElement.Name)
         Throw New ArgumentException(message)

@@ -113,8 +113,8 @@ Namespace Model.Designer
     Public Const PROPERTYNAME_REPORTID As String = "ReportId"
     Public Const PROPERTYNAME_REPORTNAME As String = "ReportName"
 
-    Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-      Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+    Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+      Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
       BaseToXml(currentElement)
       SetAttribute(currentElement, PROPERTYNAME_REPORTID, Me.ReportId)
       SetAttribute(currentElement, PROPERTYNAME_SHOW_LABEL_BOOL, Me.ShowLabel)
@@ -125,7 +125,7 @@ Namespace Model.Designer
     ''' The element name must be "Report". A missing ReportId keeps -1 (none), and a missing
     ''' ShowLabel keeps True.
     ''' </summary>
-    Public Shared Shadows Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As Report
+    Public Shared Shadows Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As Report
       If (currentElement.Name <> GetType(Report).Name) Then
         Dim message As String = String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", GetType(Report).Name, currentElement.Name)
         Throw New ArgumentException(message)

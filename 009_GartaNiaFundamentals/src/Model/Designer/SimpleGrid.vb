@@ -16,8 +16,8 @@ Namespace Model.Designer
     ''' <summary>
     ''' Only base attributes are written, because this class adds no properties.
     ''' </summary>
-    Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-      Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+    Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+      Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
       BaseToXml(currentElement)
 
       Return currentElement
@@ -26,7 +26,7 @@ Namespace Model.Designer
     ''' <summary>
     ''' Throws an ArgumentException unless the element name is "SimpleGrid".
     ''' </summary>
-    Public Shared Shadows Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As SimpleGrid
+    Public Shared Shadows Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As SimpleGrid
       If (currentElement.Name <> GetType(SimpleGrid).Name) Then
         Dim message As String = String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", GetType(SimpleGrid).Name, currentElement.Name)
         Throw New ArgumentException(message)

@@ -24,8 +24,8 @@ Namespace Model.Designer
     ''' The attribute names are literal strings rather than constants. They must match the names
     ''' read in FromXml exactly, or the values will not round-trip.
     ''' </summary>
-    Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-      Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+    Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+      Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
       BaseToXml(currentElement)
       SetAttribute(currentElement, "minimumNumberOfEntries", Me.MinimumNumberOfEntries)
       SetAttribute(currentElement, "maximumNumberOfEntries", Me.MaximumNumberOfEntries)
@@ -36,7 +36,7 @@ Namespace Model.Designer
     ''' Throws an ArgumentException unless the element name is "Subject". Base attributes are read
     ''' first.
     ''' </summary>
-    Public Shared Shadows Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As Subject
+    Public Shared Shadows Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As Subject
       If (currentElement.Name <> GetType(Subject).Name) Then
         Dim message As String = String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", GetType(Subject).Name, currentElement.Name)
         Throw New ArgumentException(message)

@@ -30,8 +30,8 @@ Namespace Model.Designer
     ''' <summary>
     ''' Each option is written after the base attributes under its boolean property name.
     ''' </summary>
-    Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-      Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+    Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+      Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
       BaseToXml(currentElement)
 
       SetAttribute(currentElement, PROPERTYNAME_BUTTON_EXPORTTOPDF_VISIBLE, Me.ButtonExportToPdfVisible)
@@ -44,7 +44,7 @@ Namespace Model.Designer
     ''' <summary>
     ''' Throws an ArgumentException unless the element name is "SuperGrid".
     ''' </summary>
-    Public Shared Shadows Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As SuperGrid
+    Public Shared Shadows Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As SuperGrid
       If (currentElement.Name <> GetType(SuperGrid).Name) Then
         Dim message As String = String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", GetType(SuperGrid).Name, currentElement.Name)
         Throw New ArgumentException(message)

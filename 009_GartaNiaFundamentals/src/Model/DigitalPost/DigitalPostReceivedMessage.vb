@@ -44,8 +44,8 @@ Namespace Model.DigitalPost
     ''' <returns></returns>
     Public Property ReceivedDate As Date
 
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-      Dim element As Xml.XmlElement = MyBase.ToXml(parentElement)
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+      Dim element As System.Xml.XmlElement = MyBase.ToXml(parentElement)
       ' Id 0 marks an unsaved message and is omitted, so FromXml leaves it at 0.
       If Me.Id <> 0 Then
         SetAttribute(element, "id", Me.Id)
@@ -83,7 +83,7 @@ Namespace Model.DigitalPost
     ''' attribute is optional, and a missing one keeps the constructor default, which matches what
     ''' ToXml leaves out.
     ''' </summary>
-    Public Shared Shadows Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As DigitalPostReceivedMessage
+    Public Shared Shadows Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As DigitalPostReceivedMessage
       If currentElement.Name <> GetType(DigitalPostReceivedMessage).Name Then
         Throw New ArgumentException(String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", GetType(DigitalPostReceivedMessage).Name, currentElement.Name))
       End If

@@ -35,8 +35,8 @@ Namespace Model.DigitalPost
       End Set
     End Property
 
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-      Dim element As Xml.XmlElement
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+      Dim element As System.Xml.XmlElement
       element = MyBase.ToXml(parentElement)
 
       ' All attributes are written unconditionally, and FromXml reads them all without checking
@@ -52,7 +52,7 @@ Namespace Model.DigitalPost
       Return element
     End Function
 
-    Public Shared Shadows Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As DigitalPostReceiverSystem
+    Public Shared Shadows Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As DigitalPostReceiverSystem
       Dim obj As DigitalPostReceiverSystem
 
       If currentElement.Name <> GetType(DigitalPostReceiverSystem).Name Then Throw New ArgumentException(String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", GetType(DigitalPostReceiverSystem).Name, currentElement.Name))

@@ -34,8 +34,8 @@ Namespace Model.DigitalPost
       End Set
     End Property
 
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-      Dim element As Xml.XmlElement
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+      Dim element As System.Xml.XmlElement
       element = MyBase.ToXml(parentElement)
 
       ' The attribute names here and in FromXml must match exactly, including the "aPIKey" casing,
@@ -55,7 +55,7 @@ Namespace Model.DigitalPost
       Return element
     End Function
 
-    Public Shared Shadows Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As DigitalPostSenderSystem
+    Public Shared Shadows Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As DigitalPostSenderSystem
       Dim obj As DigitalPostSenderSystem
 
       If currentElement.Name <> GetType(DigitalPostSenderSystem).Name Then Throw New ArgumentException(String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", GetType(DigitalPostSenderSystem).Name, currentElement.Name))

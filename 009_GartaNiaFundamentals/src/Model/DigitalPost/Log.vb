@@ -71,8 +71,8 @@ Namespace Model.DigitalPost
       Message = 2
     End Enum
 
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-      Dim element As Xml.XmlElement
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+      Dim element As System.Xml.XmlElement
       element = MyBase.ToXml(parentElement)
 
       If Me.Id <> 0 Then
@@ -97,7 +97,7 @@ Namespace Model.DigitalPost
       Return element
     End Function
 
-    Public Shared Shadows Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As Log
+    Public Shared Shadows Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As Log
       Dim logEntry As Log
 
       If currentElement.Name <> GetType(Log).Name Then Throw New ArgumentException(String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", GetType(Log).Name, currentElement.Name))

@@ -496,8 +496,8 @@ Namespace Model.DigitalPost
         ''' default when an attribute is absent, so both methods must change together when a default
         ''' changes.
         ''' </summary>
-        Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-            Dim element As Xml.XmlElement = MyBase.ToXml(parentElement)
+        Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+            Dim element As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
             If Me.Id <> 0 Then SetAttribute(element, "id", Me.Id)
 
@@ -558,7 +558,7 @@ Namespace Model.DigitalPost
         ''' Creating the instance generates a fresh MessageUUID. If "msgUID" is absent, the loaded
         ''' message keeps that new GUID rather than an empty value.
         ''' </summary>
-        Public Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As Message
+        Public Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As Message
             ' The element name must equal the class name "Message", otherwise ArgumentException is
             ' thrown.
             If currentElement.Name <> GetType(Message).Name Then Throw New ArgumentException(String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", GetType(Message).Name, currentElement.Name))

@@ -29,8 +29,8 @@ Public Class SubscriptionInfo
         Me.ErrMsg = errorMessage
     End Sub
 
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-        Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+        Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
         Me.SetAttribute(currentElement, "cpr", CPR)
         Me.SetAttribute(currentElement, "errMsg", ErrMsg)
         Me.SetAttribute(currentElement, "subscribed", Subscribed)
@@ -41,7 +41,7 @@ Public Class SubscriptionInfo
     ''' Every attribute is optional. A missing one keeps its default ("" or False), so an element
     ''' with only errMsg reads back as an unsubscribed error result.
     ''' </summary>
-    Public Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As SubscriptionInfo
+    Public Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As SubscriptionInfo
         If currentElement.Name <> GetType(SubscriptionInfo).Name Then
             Throw New ArgumentException(String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.",
                                                          GetType(SubscriptionInfo).Name,

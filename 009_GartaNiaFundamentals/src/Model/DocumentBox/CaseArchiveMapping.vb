@@ -43,7 +43,7 @@ Public Class CaseArchiveMapping
     ''' back as 0.
     ''' </summary>
     Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
-        Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+        Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
         Me.SetAttribute(currentElement, "id", Me.Id)
         Me.SetAttribute(currentElement, "name", Me.Name)
         ' Identity is 0, so only Number is written.
@@ -79,7 +79,7 @@ Public Class CaseArchiveMapping
         Return currentElement
     End Function
 
-    Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As Xml.XmlElement) As CaseArchiveMapping
+    Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As System.Xml.XmlElement) As CaseArchiveMapping
         If currentElement.Name <> GetType(CaseArchiveMapping).Name Then
             Throw New ArgumentException(String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.",
                                                          GetType(CaseArchiveMapping).Name,

@@ -108,7 +108,7 @@ Public Class FileReportObject
     ''' parentElement before returning. Nothing is returned to the caller.
     ''' </summary>
     Public Overloads Sub ToXml(parentElement As System.Xml.XmlElement, name As String)
-        Dim element As Xml.XmlElement = parentElement.OwnerDocument.CreateElement(name)
+        Dim element As System.Xml.XmlElement = parentElement.OwnerDocument.CreateElement(name)
         SetAttribute(element, "objectName", Me.ObjectName)
         SetAttribute(element, "objectType", Me.ObjectType)
         ' Reading FileType sorts FileTypes as a side effect of serialising.
@@ -140,7 +140,7 @@ Public Class FileReportObject
         Return element
     End Function
 
-    Public Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As FileReportObject
+    Public Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As FileReportObject
         ' Only an element whose tag is exactly "FileReportObject" is accepted. Anything else
         ' throws ArgumentException before any field is read.
         If currentElement.Name <> GetType(FileReportObject).Name Then
@@ -167,11 +167,11 @@ Public Class FileReportObject
     ''' Non-element nodes with that name are skipped. Unlike the single-element overload, no tag
     ''' check is made on the child.
     ''' </summary>
-    Public Shared Function FromXml(provider As Provider, parentElement As Xml.XmlElement, name As String) As FileReportObject
+    Public Shared Function FromXml(provider As Provider, parentElement As System.Xml.XmlElement, name As String) As FileReportObject
         If parentElement.HasChildNodes Then
             For Each childNode As Xml.XmlNode In parentElement.ChildNodes
                 If childNode.Name = name Then
-                    Dim childElement As Xml.XmlElement = TryCast(childNode, Xml.XmlElement)
+                    Dim childElement As System.Xml.XmlElement = TryCast(childNode, System.Xml.XmlElement)
                     If childElement IsNot Nothing Then
                         Dim obj As New FileReportObject(provider)
                         With obj

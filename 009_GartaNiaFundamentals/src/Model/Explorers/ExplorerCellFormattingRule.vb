@@ -175,8 +175,8 @@ Public Class ExplorerCellFormattingRule
 	''' <summary>
 	''' These attribute names must stay in step with FromXml.
 	''' </summary>
-	Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-		Dim element As Xml.XmlElement = MyBase.ToXml(parentElement)
+	Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+		Dim element As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
 		SetAttribute(element, "id", ExplorerCellFormattingRuleId)
 		SetAttribute(element, "pId", ParentId)
@@ -189,7 +189,7 @@ Public Class ExplorerCellFormattingRule
 		Return element
 	End Function
 
-	Public Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As ExplorerCellFormattingRule
+	Public Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As ExplorerCellFormattingRule
 		If provider Is Nothing Then Throw New ArgumentNullException("provider")
 
 		' Rejects any element whose name is not the class name.
@@ -222,7 +222,7 @@ Public Class ExplorerCellFormattingRule
 	Private Function PackFontXml(fontToPack As Font) As String
 		Dim xmlDoc As New System.Xml.XmlDocument
 		Dim fontElement As System.Xml.XmlElement = xmlDoc.CreateElement("font")
-		Dim objectElement As Xml.XmlElement = fontElement.OwnerDocument.CreateElement(Me.GetType().Name)
+		Dim objectElement As System.Xml.XmlElement = fontElement.OwnerDocument.CreateElement(Me.GetType().Name)
 		fontElement.AppendChild(objectElement)
 		xmlDoc.AppendChild(fontElement)
 		If fontToPack IsNot Nothing Then

@@ -301,8 +301,8 @@ Namespace Model.Explorers
             End Set
         End Property
 
-        Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-            Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+        Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+            Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
             SetAttribute(currentElement, "id", Me.ExplorerColumnDescriptorId)
             SetAttribute(currentElement, "vId", Me.ExplorerViewId)
@@ -341,7 +341,7 @@ Namespace Model.Explorers
             Return currentElement
         End Function
 
-        Public Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As ExplorerColumnDescriptor
+        Public Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As ExplorerColumnDescriptor
             If provider Is Nothing Then Throw New ArgumentNullException("provider")
 
             '------------------

@@ -39,8 +39,8 @@ Public Class ObjectCustomFieldValue
 
 #Region "Serialization"
 
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-        Dim element As Xml.XmlElement = MyBase.ToXml(parentElement)
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+        Dim element As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
         ' The short attribute names must match those read back in FromXml.
         SetAttribute(element, "id", Id)
@@ -53,7 +53,7 @@ Public Class ObjectCustomFieldValue
         Return element
     End Function
 
-    Public Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As ObjectCustomFieldValue
+    Public Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As ObjectCustomFieldValue
 
         If (provider Is Nothing) Then Throw New ArgumentNullException("provider")
         ' The element name must equal the class name, or ArgumentException is thrown.
@@ -169,7 +169,7 @@ Public Class ObjectCustomFieldValue
 
             ' Each child node of the root is cast to XmlElement, so the custom data must hold only
             ' element children.
-            For Each currentElement As Xml.XmlElement In doc.DocumentElement
+            For Each currentElement As System.Xml.XmlElement In doc.DocumentElement
                 ' Elements named "row" in any letter case are skipped.
                 If currentElement.Name.ToLower() <> "row" Then
                     row = Create(provider)

@@ -144,8 +144,8 @@ Public Class ExternalPublishedElement
     ''' <summary>
     ''' The attribute names must match those read in FromXml.
     ''' </summary>
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-        Dim element As Xml.XmlElement = MyBase.ToXml(parentElement)
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+        Dim element As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
         SetAttribute(element, "externalPublishedElementId", ExternalPublishedElementId)
         SetAttribute(element, "recordId", RecordId)
@@ -176,7 +176,7 @@ Public Class ExternalPublishedElement
         Return element
     End Function
 
-    Public Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As ExternalPublishedElement
+    Public Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As ExternalPublishedElement
 
         ' The element name must equal the class name, or ArgumentException is thrown.
         If currentElement.Name <> GetType(ExternalPublishedElement).Name Then Throw New ArgumentException(String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", GetType(ExternalPublishedElement).Name, currentElement.Name))

@@ -235,10 +235,10 @@ Namespace Model.HierachyItems
             ' UnPackExplorerColumnDescriptorResponse reads the same names, so the two must change
             ' together.
             Dim doc As New Xml.XmlDocument
-            Dim root As Xml.XmlElement
+            Dim root As System.Xml.XmlElement
             root = doc.CreateElement("object")
             For Each st As KeyValuePair(Of Integer, String) In ExplorerColumnDescriptorResponse
-                Dim curElem As Xml.XmlElement = doc.CreateElement("ecdr")
+                Dim curElem As System.Xml.XmlElement = doc.CreateElement("ecdr")
                 curElem.Attributes.Append(doc.CreateAttribute("id")).Value = st.Key.ToString
                 curElem.Attributes.Append(doc.CreateAttribute("value")).Value = st.Value
                 root.AppendChild(curElem)

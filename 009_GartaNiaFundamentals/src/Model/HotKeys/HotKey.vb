@@ -112,7 +112,7 @@ Namespace Model.HotKeys
         ''' All four values are written as integers, the same form FromXml reads back.
         ''' </summary>
         Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
-            Dim ret As Xml.XmlElement = MyBase.ToXml(parentElement)
+            Dim ret As System.Xml.XmlElement = MyBase.ToXml(parentElement)
             SetAttribute(ret, "action", CInt(Me.Action))
             SetAttribute(ret, "keyData", CInt(Me.KeyData))
             SetAttribute(ret, "nodeType", CInt(Me.NodeType))

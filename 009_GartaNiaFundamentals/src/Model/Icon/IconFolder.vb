@@ -112,7 +112,7 @@ Public Class IconFolder
   ''' <param name="currentElement">The element containing the XML</param>
   ''' <returns>An instance of this class</returns>
   ''' <remarks>Because the class constructor is declared as Friend, this shared factory method provides an API for creating new objects based on XML data</remarks>
-  Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As Xml.XmlElement) As IconFolder
+  Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As System.Xml.XmlElement) As IconFolder
     If provider Is Nothing Then Throw New ArgumentNullException("provider")
     ' The element name must match the class name exactly, or the XML is rejected.
     If currentElement.Name <> GetType(IconFolder).Name Then
@@ -128,8 +128,8 @@ Public Class IconFolder
     Return iconFolder
   End Function
 
-  Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-    Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+  Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+    Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
     ' These attribute names must match the ones read in FromXml. Renaming one side breaks the
     ' round trip.
     SetAttribute(currentElement, "iconFolderId", IconFolderId)

@@ -68,7 +68,7 @@ Namespace Model.ImageMetadata
         ''' <returns>The created Image Metadata Rule object.</returns>
         ''' <remarks>
         ''' </remarks>
-        Public Overloads Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As Xml.XmlElement) As ImageRule
+        Public Overloads Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As System.Xml.XmlElement) As ImageRule
             ' Only the provider is checked for Nothing. The element must not be Nothing, because
             ' its Name is read right away.
             If (provider Is Nothing) Then
@@ -94,7 +94,7 @@ Namespace Model.ImageMetadata
         ''' <param name="name">The name of the child element.</param>
         ''' <returns>The created Image Metadata Rule object.</returns>
         ''' <remarks></remarks>
-        Public Overloads Shared Function FromXml(ByVal provider As Provider, ByVal parentElement As Xml.XmlElement, ByVal name As String) As ImageRule
+        Public Overloads Shared Function FromXml(ByVal provider As Provider, ByVal parentElement As System.Xml.XmlElement, ByVal name As String) As ImageRule
             ' This searches direct children only. The first child whose name matches and that has
             ' child nodes wins, and later siblings with the same name are ignored.
             If parentElement.HasChildNodes = True Then
@@ -121,10 +121,10 @@ Namespace Model.ImageMetadata
         ''' <remarks>
         '''     Structure
         ''' </remarks>
-        Public Overrides Function ToXml(ByVal parentElement As Xml.XmlElement) As Xml.XmlElement
+        Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
             ' Only the two values that FromXml reads are written here. Change both methods
             ' together, or saved rules will not load back.
-            Dim elem As Xml.XmlElement = MyBase.ToXml(parentElement)
+            Dim elem As System.Xml.XmlElement = MyBase.ToXml(parentElement)
             ' The enum is stored as its number. Renaming a member leaves saved XML readable, but
             ' renumbering one changes the meaning of stored rules.
             SetAttribute(elem, "imageMetadataType", CInt(Me.ImageMetadataType))
@@ -201,7 +201,7 @@ Namespace Model.ImageMetadata
         ''' </summary>
         ''' <returns></returns>
         ''' <remarks></remarks>
-        Public Shared Function GetSupportedBaseFieldTypeList() As Designer.BaseFieldType()
+        Public Shared Function GetSupportedBaseFieldTypeList() As GartaNia.Fundamentals.Enums.Designer.BaseFieldType()
             ' This is the union of every list GetAvailabelBaseFieldTypeList can return. A field
             ' type added there must also be added here.
             Dim fieldTypes As New List(Of Designer.BaseFieldType)
@@ -219,7 +219,7 @@ Namespace Model.ImageMetadata
         ''' </summary>
         ''' <returns></returns>
         ''' <remarks></remarks>
-        Public Function GetAvailabelBaseFieldTypeList() As Designer.BaseFieldType()
+        Public Function GetAvailabelBaseFieldTypeList() As GartaNia.Fundamentals.Enums.Designer.BaseFieldType()
             ' The checks run in order: date, then integer, then double. A tag that reports more
             ' than one type gets the list of the first match.
             If Me.ExifTag IsNot Nothing Then

@@ -537,7 +537,7 @@ Namespace Model.Integration
         ''' <summary>
         ''' The element name must equal the class name, otherwise ArgumentException is thrown.
         ''' </summary>
-        Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As Xml.XmlElement) As AutomaticFileCreation
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As System.Xml.XmlElement) As AutomaticFileCreation
 
             ' checking element name
             If currentElement.Name <> GetType(AutomaticFileCreation).Name Then

@@ -360,9 +360,9 @@ Namespace Model.LicenseManager
         ''' The modules and licenseLanguages elements are always written, even when empty, so
         ''' readers can rely on both existing.
         ''' </summary>
-        Public Sub PackXml(ByVal parentElement As Xml.XmlElement)
+        Public Sub PackXml(ByVal parentElement As System.Xml.XmlElement)
 
-            Dim element As Xml.XmlElement
+            Dim element As System.Xml.XmlElement
 
             'Write modules
             element = parentElement.OwnerDocument.CreateElement("modules")
@@ -660,13 +660,13 @@ Namespace Model.LicenseManager
         ''' </summary>
         ''' <param name="parentElement"></param>
         ''' <remarks></remarks>
-        Public Sub DebugPackXmlForFullLicense(parentElement As Xml.XmlElement, ByRef countUsers As Integer,
+        Public Sub DebugPackXmlForFullLicense(parentElement As System.Xml.XmlElement, ByRef countUsers As Integer,
                                               ByRef listNotIncludedModules As String, ByRef countNotIncludedModules As Integer)
 
             ' Writes every module type into the XML. Obligatory types missing from this license
             ' are made up; other missing types are reported through the ByRef outputs. countUsers
             ' is changed only when a NumberUsers module exists.
-            Dim element As Xml.XmlElement
+            Dim element As System.Xml.XmlElement
 
             'Write modules
             element = parentElement.OwnerDocument.CreateElement("modules")

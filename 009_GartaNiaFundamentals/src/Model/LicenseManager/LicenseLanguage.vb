@@ -40,8 +40,8 @@ Namespace Model.LicenseManager
 #Region " Methods "
 
 #Region "XML"
-    Public Sub PackXml(ByVal parentElement As Xml.XmlElement)
-      Dim element As Xml.XmlElement
+    Public Sub PackXml(ByVal parentElement As System.Xml.XmlElement)
+      Dim element As System.Xml.XmlElement
 
       element = parentElement.OwnerDocument.CreateElement("licenseLanguage")
       ' The numeric enum value is written, not the name, so renaming enum members keeps the XML

@@ -139,9 +139,9 @@ Namespace Model.LicenseManager
 
 #Region "XML"
 
-        Public Sub PackXml(ByVal parentElement As Xml.XmlElement)
+        Public Sub PackXml(ByVal parentElement As System.Xml.XmlElement)
 
-            Dim element As Xml.XmlElement
+            Dim element As System.Xml.XmlElement
 
             element = parentElement.OwnerDocument.CreateElement("module")
             parentElement.AppendChild(element)

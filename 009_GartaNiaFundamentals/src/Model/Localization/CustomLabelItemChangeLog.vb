@@ -126,7 +126,7 @@ Namespace Model.Localization
 
 
 #Region "FromXml"
-        Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As Xml.XmlElement) As CustomLabelItemChangeLog
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As System.Xml.XmlElement) As CustomLabelItemChangeLog
             If provider Is Nothing Then
                 Throw New ArgumentNullException("provider")
             End If

@@ -11,7 +11,7 @@ Namespace Model.Log
     ''' A log entry.
     ''' </summary>
     Public Class LogEntry
-        Inherits GartaNia.Fundamentals.GartaNiaObject
+        Inherits GartaNia.Fundamentals.Model.GartaNiaObject
 
         ''' <summary>
         ''' An <see cref="ActionType"/> with values indicating the different supported actions
@@ -1131,7 +1131,7 @@ Namespace Model.Log
             End If
         End Function
 
-        Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
+        Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
             Dim result As XmlElement = MyBase.ToXml(parentElement)
 
             SetAttribute(result, "logEntryId", Me.LogEntryId)

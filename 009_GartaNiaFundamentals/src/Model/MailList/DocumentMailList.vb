@@ -802,7 +802,7 @@ Inherits GartaNiaObject
     ''' The element's tag must equal the class name, DocumentMailList, or an ArgumentException is
     ''' thrown.
     ''' </summary>
-    Public Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As DocumentMailList
+    Public Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As DocumentMailList
         If (provider Is Nothing) Then
             Throw New ArgumentNullException("provider")
         End If
@@ -816,7 +816,7 @@ Inherits GartaNiaObject
     ''' Returns the first direct child element whose tag equals name. Returns Nothing when there is
     ''' no such child or no children at all.
     ''' </summary>
-    Public Shared Function FromXml(provider As Provider, parentElement As Xml.XmlElement, name As String) As DocumentMailList
+    Public Shared Function FromXml(provider As Provider, parentElement As System.Xml.XmlElement, name As String) As DocumentMailList
         If (provider Is Nothing) Then
             Throw New ArgumentNullException("provider")
         End If
@@ -825,7 +825,7 @@ Inherits GartaNiaObject
         End If
         For Each objectNode As Xml.XmlNode In parentElement.ChildNodes
             If objectNode.Name = name Then
-                Dim objectElement As Xml.XmlElement = TryCast(objectNode, Xml.XmlElement)
+                Dim objectElement As System.Xml.XmlElement = TryCast(objectNode, System.Xml.XmlElement)
                 If objectElement IsNot Nothing Then
                     Return GetDocumentMailListFromXml(provider, objectElement)
                 End If
@@ -838,7 +838,7 @@ Inherits GartaNiaObject
     ''' There is no Nothing check on provider here; its DocumentMailListPart member is used to read
     ''' the parts. The public FromXml overloads check provider first.
     ''' </summary>
-    Public Shared Function GetDocumentMailListFromXml(provider As Provider, xmlElement As Xml.XmlElement) As DocumentMailList
+    Public Shared Function GetDocumentMailListFromXml(provider As Provider, xmlElement As System.Xml.XmlElement) As DocumentMailList
         Dim documentMailList As DocumentMailList = New DocumentMailList(provider)
         With documentMailList
             .DocumentId = SerializableObject.GetInteger(xmlElement, "documentId")
@@ -910,8 +910,8 @@ Inherits GartaNiaObject
     ''' <summary>
     ''' The base class creates the element, and this class then adds its own attributes to it.
     ''' </summary>
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-        Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+        Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
         FillXmlElement(currentElement)
         Return currentElement
     End Function
@@ -920,13 +920,13 @@ Inherits GartaNiaObject
     ''' This overload creates a bare element with the given tag and does not call the base ToXml, so
     ''' only the attributes written by FillXmlElement end up on it.
     ''' </summary>
-    Public Overloads Sub ToXml(parentElement As Xml.XmlElement, name As String)
-        Dim xmlElement As Xml.XmlElement = parentElement.OwnerDocument.CreateElement(name)
+    Public Overloads Sub ToXml(parentElement As System.Xml.XmlElement, name As String)
+        Dim xmlElement As System.Xml.XmlElement = parentElement.OwnerDocument.CreateElement(name)
         FillXmlElement(xmlElement)
         parentElement.AppendChild(xmlElement)
     End Sub
 
-    Private Overloads Sub FillXmlElement(ByRef xmlElement As Xml.XmlElement)
+    Private Overloads Sub FillXmlElement(ByRef xmlElement As System.Xml.XmlElement)
         SetAttribute(xmlElement, "documentId", DocumentId)
         SetAttribute(xmlElement, "mailListTypeId", MailListTypeId)
         SetAttribute(xmlElement, "sender", Sender)

@@ -1366,7 +1366,7 @@ Namespace Model.MetaForms
 
       ' A _LetterMergeDistribution element is expected directly under the root. Each child becomes
       ' a Text field whose Name and Label are the element name and whose Tag holds its text.
-      Dim distributionXmlNode As Xml.XmlElement = TryCast(xmlDoc.DocumentElement.SelectSingleNode("_LetterMergeDistribution"), Xml.XmlElement)
+      Dim distributionXmlNode As System.Xml.XmlElement = TryCast(xmlDoc.DocumentElement.SelectSingleNode("_LetterMergeDistribution"), System.Xml.XmlElement)
 
       For Each fildXmlNode As Xml.XmlNode In distributionXmlNode.ChildNodes
         distributionField = New Field(provider)

@@ -15,7 +15,7 @@ Namespace Model.MetaForms
     ''' </summary>
     ''' -----------------------------------------------------------------------------
     Public Class Form
-        Inherits GartaNia.Fundamentals.GartaNiaObject
+        Inherits GartaNia.Fundamentals.Model.GartaNiaObject
 
         ''' <summary>
         ''' Passed unchanged to the data provider's list loaders; ByName is the default for most of

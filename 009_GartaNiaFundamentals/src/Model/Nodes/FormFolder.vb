@@ -7,7 +7,7 @@ Namespace Model.Nodes
 Public Class FormFolder
     Inherits NodeBase
     Implements Interfaces.IObjectWithPermissions
-    Implements Interfaces.INodeWithFilePermissions
+    Implements GartaNia.Fundamentals.Interfaces.INodeWithFilePermissions
 
 #Region "Constuctors"
 
@@ -58,7 +58,7 @@ Public Class FormFolder
 
 #Region "Properties"
 
-    Public Property FileId() As Integer Implements Interfaces.INodeWithFilePermissions.FileId
+    Public Property FileId() As Integer Implements GartaNia.Fundamentals.Interfaces.INodeWithFilePermissions.FileId
 
     ''' <summary>
     ''' The file status assigned to this folder.
@@ -71,9 +71,9 @@ Public Class FormFolder
     Public Property ParentFileIsLocked As Boolean = False
 
 
-    Public Property PermissionRootRecordId As Integer Implements Interfaces.INodeWithFilePermissions.PermissionRootRecordId
-    Public Property PermissionRootTableId As Enums.TableId Implements Interfaces.INodeWithFilePermissions.PermissionRootTableId
-    Public Property PermissionsDisconnected As Boolean Implements Interfaces.INodeWithFilePermissions.PermissionsDisconnected
+    Public Property PermissionRootRecordId As Integer Implements GartaNia.Fundamentals.Interfaces.INodeWithFilePermissions.PermissionRootRecordId
+    Public Property PermissionRootTableId As Enums.TableId Implements GartaNia.Fundamentals.Interfaces.INodeWithFilePermissions.PermissionRootTableId
+    Public Property PermissionsDisconnected As Boolean Implements GartaNia.Fundamentals.Interfaces.INodeWithFilePermissions.PermissionsDisconnected
 
     ''' <summary>
     ''' Serializes the object to XML

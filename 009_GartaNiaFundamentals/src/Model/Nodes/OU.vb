@@ -38,7 +38,7 @@ Namespace Model.Nodes
         ''' </summary>
         Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
 
-            Dim node As Xml.XmlElement = MyBase.ToXml(parentElement)
+            Dim node As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
             Return node
         End Function

@@ -41,7 +41,7 @@ Namespace Model.Nodes
         End Function
 
         Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
-            Dim node As Xml.XmlElement = MyBase.ToXml(parentElement)
+            Dim node As System.Xml.XmlElement = MyBase.ToXml(parentElement)
             ' Written as the "OUID" attribute so the owning unit travels with the serialized node.
             Me.SetAttribute(node, "OUID", OUID)
             Return node

@@ -189,8 +189,8 @@ Public Class PersonNode
 		End Get
 	End Property
 
-	Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-		Dim myData As Xml.XmlElement = MyBase.ToXml(parentElement)
+	Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+		Dim myData As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
 		' These attributes are written even at default values, so readers always find iconId,
 		' contactTypeId, isShortcut and companyId.

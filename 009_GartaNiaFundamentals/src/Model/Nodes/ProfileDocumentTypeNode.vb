@@ -45,8 +45,8 @@ Namespace Model.Nodes
     ''' <summary>
     ''' Adds nothing to the base XML; the output is identical to NodeBase.ToXml.
     ''' </summary>
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-        Dim myData As Xml.XmlElement = MyBase.ToXml(parentElement)
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+        Dim myData As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
         Return myData
     End Function

@@ -40,8 +40,8 @@ Namespace Model.Nodes
 		''' <summary>
 		''' The output is exactly the base node XML; no file type attributes are added.
 		''' </summary>
-		Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-			Dim myData As Xml.XmlElement = MyBase.ToXml(parentElement)
+		Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+			Dim myData As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
         Return myData
     End Function

@@ -40,8 +40,8 @@ Public Class Root
 	''' <param name="parentElement"></param>
 	''' <returns></returns>
 	''' <remarks></remarks>
-	Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-		Dim myData As Xml.XmlElement = MyBase.ToXml(parentElement)
+	Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+		Dim myData As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 		' Writes the image set through SetImage as its integer value. If SetImage was never
 		' called, this is the enum's zero value.
 		SetAttribute(myData, "image", CInt(_Image).ToString)

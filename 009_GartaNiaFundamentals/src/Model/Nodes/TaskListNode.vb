@@ -85,8 +85,8 @@ Public Class TaskListNode
 		End Get
 	End Property
 
-	Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-		Dim myData As Xml.XmlElement = MyBase.ToXml(parentElement)
+	Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+		Dim myData As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 		' Always written, so readers get False rather than a missing attribute when the list is
 		' not used by notifications.
 		SetAttribute(myData, "inUseByNotifications", InUseByNotifications)

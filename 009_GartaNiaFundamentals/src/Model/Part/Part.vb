@@ -618,8 +618,8 @@ Namespace Model.Part
         ''' This writes the short form. Each case casts Me to a subtype, so PartTableId must match
         ''' the runtime type, or the cast throws InvalidCastException.
         ''' </summary>
-        Public Overrides Function ToXml_Basic(parentElement As Xml.XmlElement) As Xml.XmlElement
-            Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+        Public Overrides Function ToXml_Basic(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+            Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
             SetAttribute(currentElement, "partId", PartId)
             SetAttribute(currentElement, "partName", DisplayName)
@@ -694,10 +694,10 @@ Namespace Model.Part
         ''' and ContactPickerPart and DigitalPostShipmentPart are not read back here. Every
         ''' attribute is optional, and missing ones keep their defaults.
         ''' </summary>
-        Public Shared Function FromXml_Basic(provider As Provider, parentElement As Xml.XmlElement, name As String) As Part
+        Public Shared Function FromXml_Basic(provider As Provider, parentElement As System.Xml.XmlElement, name As String) As Part
             Dim resultPart As Part = Nothing
             'Part
-            Dim localParentElement As Xml.XmlElement = parentElement
+            Dim localParentElement As System.Xml.XmlElement = parentElement
             If localParentElement IsNot Nothing Then
 
                 Select Case localParentElement.Name
@@ -840,7 +840,7 @@ Namespace Model.Part
         ''' attributes below are read without checking that they exist, unlike the optional ones
         ''' after them.
         ''' </summary>
-        Public Shared Function FromXml_Basic(provider As Provider, childElement As Xml.XmlElement) As Part
+        Public Shared Function FromXml_Basic(provider As Provider, childElement As System.Xml.XmlElement) As Part
 
             Dim resultPart As GartaNia.Fundamentals.Model.Part.Part = Nothing
 
@@ -949,8 +949,8 @@ Namespace Model.Part
         ''' This writes the full form. The same cast rule as in ToXml_Basic applies: PartTableId
         ''' must match the runtime subtype.
         ''' </summary>
-        Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-            Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+        Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+            Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
             SetAttribute(currentElement, "partId", PartId)
             SetAttribute(currentElement, "partName", DisplayName)
@@ -1042,7 +1042,7 @@ Namespace Model.Part
         ''' 1. No user friendliness is defined on this level for variables available for users.
         ''' 2. Provider. Note that this property is never part of XML.
         ''' </remarks>
-        Protected Overrides Function ToUserFriendlyXmlVersion1_0(parentElement As Xml.XmlElement) As Xml.XmlElement
+        Protected Overrides Function ToUserFriendlyXmlVersion1_0(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
             Return ToXml(parentElement)
         End Function
 
@@ -1051,10 +1051,10 @@ Namespace Model.Part
         ''' Try blocks that discard errors. A bad nested element then leaves that link unset instead
         ''' of failing the whole part.
         ''' </summary>
-        Public Shared Function FromXml(provider As Provider, parentElement As Xml.XmlElement, name As String) As Part
+        Public Shared Function FromXml(provider As Provider, parentElement As System.Xml.XmlElement, name As String) As Part
             Dim resultPart As Part = Nothing
             'Part
-            Dim LocalParentElement As Xml.XmlElement = parentElement
+            Dim LocalParentElement As System.Xml.XmlElement = parentElement
             If LocalParentElement IsNot Nothing Then
 
                 Select Case LocalParentElement.Name
@@ -1201,7 +1201,7 @@ Namespace Model.Part
                 If resultPart._EmailAddresses Is Nothing AndAlso
                         LocalParentElement.ChildNodes IsNot Nothing AndAlso
                             LocalParentElement.ChildNodes.Count > 0 Then
-                    For Each currChild As Xml.XmlElement In LocalParentElement.ChildNodes
+                    For Each currChild As System.Xml.XmlElement In LocalParentElement.ChildNodes
                         If currChild.Name = "emailAddresses" Then
                             resultPart._EmailAddresses = New GartaNiaObjectList(Of EmailAddress)
                         End If
@@ -1213,7 +1213,7 @@ Namespace Model.Part
                 If resultPart._Phones Is Nothing AndAlso
                         LocalParentElement.ChildNodes IsNot Nothing AndAlso
                             LocalParentElement.ChildNodes.Count > 0 Then
-                    For Each currChild As Xml.XmlElement In LocalParentElement.ChildNodes
+                    For Each currChild As System.Xml.XmlElement In LocalParentElement.ChildNodes
                         If currChild.Name = "phones" Then
                             resultPart._Phones = New GartaNiaObjectList(Of Phone)
                         End If
@@ -1272,7 +1272,7 @@ Namespace Model.Part
         ''' This reads the full form from child elements. Unlike the first overload, it has no
         ''' Nothing check and expects one of the four class names.
         ''' </summary>
-        Public Shared Function FromXml(provider As Provider, childElement As Xml.XmlElement) As Part
+        Public Shared Function FromXml(provider As Provider, childElement As System.Xml.XmlElement) As Part
 
             Dim resultPart As GartaNia.Fundamentals.Model.Part.Part = Nothing
 
@@ -1410,7 +1410,7 @@ Namespace Model.Part
         ''' Only version "1.0" is supported; any other version throws NotImplementedException.
         ''' Version 1.0 is the plain XML written by ToXml and read by FromXml.
         ''' </summary>
-        Public Shared Function FromUserFriendlyXml(provider As Provider, currentElement As Xml.XmlElement, version As String) As Part
+        Public Shared Function FromUserFriendlyXml(provider As Provider, currentElement As System.Xml.XmlElement, version As String) As Part
 
             Select Case version
                 Case "1.0"
@@ -1420,7 +1420,7 @@ Namespace Model.Part
             End Select
         End Function
 
-        Protected Shared Function FromUserFriendlyXmlVersion1_0(provider As Provider, currentElement As Xml.XmlElement) As Part
+        Protected Shared Function FromUserFriendlyXmlVersion1_0(provider As Provider, currentElement As System.Xml.XmlElement) As Part
             Return FromXml(provider, currentElement)
         End Function
 

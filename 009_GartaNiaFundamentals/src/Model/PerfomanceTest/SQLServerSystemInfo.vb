@@ -15,7 +15,7 @@ Namespace Model.PerfomanceTest
     ''' is silently dropped on that path.
     ''' </summary>
     Public Class SQLServerSystemInfo
-        Inherits Fundamentals.GartaNiaObject
+        Inherits GartaNia.Fundamentals.Model.GartaNiaObject
 
         ''' <summary>
         ''' Public factory that rejects a null provider. The Friend constructor does not check it,
@@ -435,8 +435,8 @@ Namespace Model.PerfomanceTest
         ''' Writes every property as an attribute on the element created by the base class. Each
         ''' attribute name here must match the name FromXml reads, character for character.
         ''' </summary>
-        Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-            Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+        Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+            Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
             SetAttribute(currentElement, "serverName", ServerName)
             SetAttribute(currentElement, "serverVersionFullInfo", ServerVersionFullInfo)
@@ -482,7 +482,7 @@ Namespace Model.PerfomanceTest
         ''' presence check are treated as always written. Attributes wrapped in an IsNot Nothing
         ''' check are optional, and when absent the property keeps its field default.
         ''' </summary>
-        Public Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As SQLServerSystemInfo
+        Public Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As SQLServerSystemInfo
             ' The element name must equal the class name, so renaming the class stops it from
             ' reading XML saved under the old name.
             If currentElement.Name <> GetType(SQLServerSystemInfo).Name Then

@@ -136,7 +136,7 @@ Namespace Model.PerfomanceTest
         ''' </summary>
         Public Function ToXmlString() As String
             Dim sb As New StringBuilder
-            Dim wr As New IO.StringWriter(sb)
+            Dim wr As New System.IO.StringWriter(sb)
 
             Try
                 Dim serializer = New System.Xml.Serialization.XmlSerializer(GetType(SystemDisks))

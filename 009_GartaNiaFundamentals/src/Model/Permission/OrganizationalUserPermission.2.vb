@@ -2,6 +2,6 @@ Namespace Model.Permission
   Partial Public Class OrganizationalUserPermission
     Inherits OrganizationalUserPermissionBase
     Implements IShowPermissionOnUI,
-               Permission.IShowUserPermissionOnUI
+               GartaNia.Fundamentals.Model.Permission.IShowUserPermissionOnUI
   End Class
 End Namespace

@@ -173,8 +173,8 @@ Namespace Model.Permission
     ''' type, then the attributes of each UI interface it implements. The attribute names must match
     ''' those read in FromXml and ExtractDataFromXml.
     ''' </summary>
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-      Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+      Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
       SetAttribute(currentElement, "roleId", Me.RoleId)
       SetAttribute(currentElement, "permissionId", Me.PermissionId)
@@ -274,7 +274,7 @@ Namespace Model.Permission
     ''' Picks the type by element name, which must equal the concrete class name. For a name that
     ''' matches no case, newPermission stays Nothing, and ExtractDataFromXml then throws on it.
     ''' </summary>
-    Public Overloads Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As Permission
+    Public Overloads Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As Permission
       ' Read here because the constructors need it; ExtractDataFromXml sets it again.
       Dim roleId = GetInteger(currentElement, "roleId")
 
@@ -347,7 +347,7 @@ Namespace Model.Permission
     ''' element name. The permission must already be of the matching concrete type, because
     ''' otherwise the casts to the UI interfaces throw.
     ''' </summary>
-    Public Shared Sub ExtractDataFromXml(currentElement As Xml.XmlElement, ByRef permission As Permission)
+    Public Shared Sub ExtractDataFromXml(currentElement As System.Xml.XmlElement, ByRef permission As Permission)
       permission.RoleId = GetInteger(currentElement, "roleId")
       permission.PermissionId = GetInteger(currentElement, "permissionId")
 

@@ -68,7 +68,7 @@ Namespace Model.Permission
       End If
     End Function
 
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
       Dim currentElement As XmlElement = parentElement.OwnerDocument.CreateElement("PermissionHashTable")
       parentElement.AppendChild(currentElement)
 

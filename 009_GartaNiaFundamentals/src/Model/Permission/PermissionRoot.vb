@@ -88,8 +88,8 @@ Namespace Model.Permission
       Return Me.ObjectId Xor CInt(Me.ObjectTableId)
     End Function
 #Region "Helper Functions"
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-      Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+      Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
       SetAttribute(currentElement, "objectId", Me.ObjectId)
       SetAttribute(currentElement, "objectTableId", CInt(Me.ObjectTableId))
@@ -106,7 +106,7 @@ Namespace Model.Permission
       Return FromXml(DirectCast(document.DocumentElement.FirstChild, XmlElement))
     End Function
 
-    Public Overloads Shared Function FromXml(currentElement As Xml.XmlElement) As PermissionRoot
+    Public Overloads Shared Function FromXml(currentElement As System.Xml.XmlElement) As PermissionRoot
       Dim newValue As New PermissionRoot()
 
       newValue.ObjectId = GetInteger(currentElement, "objectId")

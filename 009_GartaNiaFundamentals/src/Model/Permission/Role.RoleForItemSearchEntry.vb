@@ -186,8 +186,8 @@ Namespace Model.Permission
         End Function
 
 
-        Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-            Dim self As Xml.XmlElement = MyBase.ToXml(parentElement)
+        Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+            Dim self As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
             ' Role is written as a child element only when it is set.
             If Me.Role IsNot Nothing Then
@@ -212,7 +212,7 @@ Namespace Model.Permission
             Return self
         End Function
 
-        Public Shared Shadows Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As RoleForItemSearchEntry
+        Public Shared Shadows Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As RoleForItemSearchEntry
 
             ' The element name must equal the class name exactly, compared case-sensitively.
             ' Otherwise ArgumentException is thrown before any attribute is read.

@@ -135,8 +135,8 @@ Namespace Model.Permission
         ''' </summary>
         Public Property PageShift As Integer
 
-        Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-            Dim self As Xml.XmlElement = MyBase.ToXml(parentElement)
+        Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+            Dim self As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
             SetAttribute(self, "referenceRecordId", Me.ReferenceRecordId)
             SetAttribute(self, "referenceType", Me.ReferenceType)
@@ -158,7 +158,7 @@ Namespace Model.Permission
             Return self
         End Function
 
-        Public Shared Shadows Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As RoleForItemSearchQuery
+        Public Shared Shadows Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As RoleForItemSearchQuery
             Dim value As New RoleForItemSearchQuery(provider)
 
             ' The element name must match the class name exactly (case-sensitive); a mismatch

@@ -14,7 +14,7 @@ Namespace Model.Providers
             MyBase.New(provider)
         End Sub
 
-        Public Overrides Function FromXml(currentElement As Xml.XmlElement) As Model.ArchiveFolder
+        Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As Model.ArchiveFolder
             Return Model.ArchiveFolder.FromXml(Provider, currentElement)
         End Function
     End Class
@@ -30,7 +30,7 @@ Namespace Model.Providers
             MyBase.New(provider)
         End Sub
 
-        Public Overrides Function FromXml(currentElement As Xml.XmlElement) As Model.AutomaticDiscardingArchiveFolder
+        Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As Model.AutomaticDiscardingArchiveFolder
             Return Model.AutomaticDiscardingArchiveFolder.FromXml(Provider, currentElement)
         End Function
     End Class

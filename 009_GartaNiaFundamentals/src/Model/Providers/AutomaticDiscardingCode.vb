@@ -46,7 +46,7 @@ Namespace Model.Providers
         ''' Reading is delegated to the model's shared FromXml, passing this provider along with the
         ''' element.
         ''' </summary>
-        Public Overrides Function FromXml(currentElement As Xml.XmlElement) As Model.AutomaticDiscardingCode
+        Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As Model.AutomaticDiscardingCode
             Return Model.AutomaticDiscardingCode.FromXml(Provider, currentElement)
         End Function
     End Class

@@ -23,7 +23,7 @@ Namespace Model.Providers
             MyBase.New(provider)
         End Sub
 
-        Public Overrides Function FromXml(currentElement As Xml.XmlElement) As Model.DocumentBox.CaseArchiveMapping
+        Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As Model.DocumentBox.CaseArchiveMapping
             Return Model.DocumentBox.CaseArchiveMapping.FromXml(Provider, currentElement)
         End Function
     End Class

@@ -21,7 +21,7 @@ Namespace Model.Providers
             MyBase.New(provider)
         End Sub
 
-        Public Overrides Function FromXml(currentElement As Xml.XmlElement) As Model.ComposePdfOutputTab
+        Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As Model.ComposePdfOutputTab
             Return Model.ComposePdfOutputTab.FromXml(Provider, currentElement)
         End Function
 

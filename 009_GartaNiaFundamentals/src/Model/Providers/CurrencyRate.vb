@@ -28,7 +28,7 @@ Namespace Model.Providers
             MyBase.New(provider)
         End Sub
 
-        Public Overrides Function FromXml(currentElement As Xml.XmlElement) As Model.Currency.CurrencyRate
+        Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As Model.Currency.CurrencyRate
             Return Model.Currency.CurrencyRate.FromXml(Provider, currentElement)
         End Function
     End Class

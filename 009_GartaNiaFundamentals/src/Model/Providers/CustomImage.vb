@@ -27,7 +27,7 @@ Namespace Model.Providers
             End Get
         End Property
 
-        Public Overrides Function FromXml(currentElement As Xml.XmlElement) As Model.CustomImage
+        Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As Model.CustomImage
             Return Model.CustomImage.FromXml(Provider, currentElement)
         End Function
 

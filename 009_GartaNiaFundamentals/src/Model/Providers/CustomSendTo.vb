@@ -23,7 +23,7 @@ Namespace Model.Providers
             MyBase.New(provider)
         End Sub
 
-        Public Overrides Function FromXml(currentElement As Xml.XmlElement) As Model.CustomSendTo
+        Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As Model.CustomSendTo
             Return Model.CustomSendTo.FromXml(Provider, currentElement)
         End Function
     End Class

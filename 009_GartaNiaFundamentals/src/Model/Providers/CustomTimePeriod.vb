@@ -21,7 +21,7 @@ Namespace Model.Providers
             MyBase.New(provider)
         End Sub
 
-        Public Overrides Function FromXml(currentElement As Xml.XmlElement) As Model.CustomTimePeriod
+        Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As Model.CustomTimePeriod
             Return Model.CustomTimePeriod.FromXml(Provider, currentElement)
         End Function
     End Class

@@ -14,7 +14,7 @@ Namespace Model.Providers
             MyBase.New(provider)
         End Sub
 
-        Public Overrides Function FromXml(currentElement As Xml.XmlElement) As Model.Diagnostics.Diagnostics
+        Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As Model.Diagnostics.Diagnostics
             Return Model.Diagnostics.Diagnostics.FromXml(Provider, currentElement)
         End Function
     End Class
@@ -34,7 +34,7 @@ Namespace Model.Providers
             MyBase.New(provider)
         End Sub
 
-        Public Overrides Function FromXml(currentElement As Xml.XmlElement) As Model.Diagnostics.GartaniaTracking
+        Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As Model.Diagnostics.GartaniaTracking
             Return Model.Diagnostics.GartaniaTracking.FromXml(Provider, currentElement)
         End Function
     End Class
@@ -56,7 +56,7 @@ Namespace Model.Providers
             MyBase.New(provider)
         End Sub
 
-        Public Overrides Function FromXml(currentElement As Xml.XmlElement) As Model.Diagnostics.EventEntry
+        Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As Model.Diagnostics.EventEntry
             Return Model.Diagnostics.EventEntry.FromXml(Provider, currentElement)
         End Function
     End Class
@@ -97,7 +97,7 @@ Namespace Model.Providers
             MyBase.New(provider)
         End Sub
 
-        Public Overrides Function FromXml(currentElement As Xml.XmlElement) As Model.Diagnostics.ServiceStatus
+        Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As Model.Diagnostics.ServiceStatus
             Return Model.Diagnostics.ServiceStatus.FromXml(Provider, currentElement)
         End Function
     End Class

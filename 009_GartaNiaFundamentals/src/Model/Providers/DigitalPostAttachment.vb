@@ -17,7 +17,7 @@ Namespace Model.Providers
             MyBase.New(provider)
         End Sub
 
-        Public Overrides Function FromXml(currentElement As Xml.XmlElement) As Model.DigitalPost.Attachment
+        Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As Model.DigitalPost.Attachment
             Return Model.DigitalPost.Attachment.FromXml(Provider, currentElement)
         End Function
     End Class

@@ -14,7 +14,7 @@ Namespace Model.Providers
             MyBase.New(provider)
         End Sub
 
-        Public Overrides Function FromXml(currentElement As Xml.XmlElement) As Model.DigitalPost.Log
+        Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As Model.DigitalPost.Log
             Return Model.DigitalPost.Log.FromXml(Provider, currentElement)
         End Function
 

@@ -31,7 +31,7 @@ Namespace Model.Providers
             MyBase.New(provider)
         End Sub
 
-        Public Overrides Function FromXml(currentElement As Xml.XmlElement) As Model.DigitalPost.Message
+        Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As Model.DigitalPost.Message
             Return Model.DigitalPost.Message.FromXml(Provider, currentElement)
         End Function
     End Class

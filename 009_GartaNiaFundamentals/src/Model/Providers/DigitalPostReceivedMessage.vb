@@ -33,7 +33,7 @@ Namespace Model.Providers
             MyBase.New(provider)
         End Sub
 
-        Public Overrides Function FromXml(currentElement As Xml.XmlElement) As Model.DigitalPost.DigitalPostReceivedMessage
+        Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As Model.DigitalPost.DigitalPostReceivedMessage
             Return Model.DigitalPost.DigitalPostReceivedMessage.FromXml(Provider, currentElement)
         End Function
     End Class

@@ -22,7 +22,7 @@ Namespace Model.Providers
             MyBase.New(provider)
         End Sub
 
-        Public Overrides Function FromXml(currentElement As Xml.XmlElement) As Model.DigitalPost.DigitalPostReceiverSystem
+        Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As Model.DigitalPost.DigitalPostReceiverSystem
             Return Model.DigitalPost.DigitalPostReceiverSystem.FromXml(Provider, currentElement)
         End Function
 

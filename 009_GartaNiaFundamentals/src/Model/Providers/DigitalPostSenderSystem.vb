@@ -23,7 +23,7 @@ Namespace Model.Providers
             MyBase.New(provider)
         End Sub
 
-        Public Overrides Function FromXml(currentElement As Xml.XmlElement) As Model.DigitalPost.DigitalPostSenderSystem
+        Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As Model.DigitalPost.DigitalPostSenderSystem
             Return Model.DigitalPost.DigitalPostSenderSystem.FromXml(Provider, currentElement)
         End Function
     End Class

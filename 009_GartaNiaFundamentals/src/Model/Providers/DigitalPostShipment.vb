@@ -28,7 +28,7 @@ Namespace Model.Providers
             MyBase.New(provider)
         End Sub
 
-        Public Overrides Function FromXml(currentElement As Xml.XmlElement) As Model.DigitalPost.Shipment
+        Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As Model.DigitalPost.Shipment
             Return Model.DigitalPost.Shipment.FromXml(Provider, currentElement)
         End Function
     End Class

@@ -22,7 +22,7 @@ Namespace Model.Providers
         ''' Passes this object's Provider to the model's shared factory, so the rebuilt folder
         ''' receives the same provider this data-access object was built with.
         ''' </summary>
-        Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.Notification.DocumentFlowFolder
+        Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.Notification.DocumentFlowFolder
             Return Model.Notification.DocumentFlowFolder.FromXml(Me.Provider, currentElement)
         End Function
 

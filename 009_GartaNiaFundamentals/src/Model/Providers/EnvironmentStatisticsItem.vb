@@ -17,7 +17,7 @@ Public MustInherit Class EnvironmentStatisticsItem
     ''' <summary>
     ''' Pure pass-through to the model's FromXml, with the provider from the base class.
     ''' </summary>
-    Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.LicenseManager.EnvironmentStatisticsItem
+    Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.LicenseManager.EnvironmentStatisticsItem
         Return GartaNia.Fundamentals.Model.LicenseManager.EnvironmentStatisticsItem.FromXml(Provider, currentElement)
     End Function
 

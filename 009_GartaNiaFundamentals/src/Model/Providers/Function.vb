@@ -24,7 +24,7 @@ Namespace Model.Providers
             MyBase.New(provider)
         End Sub
 
-        Public Overrides Function FromXml(currentElement As Xml.XmlElement) As Model.Permission.Function
+        Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As Model.Permission.Function
             Return Model.Permission.Function.FromXml(Provider, currentElement)
         End Function
 

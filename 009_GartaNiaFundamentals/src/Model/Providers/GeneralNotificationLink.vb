@@ -33,7 +33,7 @@ Namespace Model.Providers
         ''' Rebuilds a link from XML through the model's factory, passing this object's Provider
         ''' along.
         ''' </summary>
-        Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.Notification.GeneralNotificationLink
+        Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.Notification.GeneralNotificationLink
             Return Model.Notification.GeneralNotificationLink.FromXml(Me.Provider, currentElement)
         End Function
 

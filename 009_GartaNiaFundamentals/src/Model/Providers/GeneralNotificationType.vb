@@ -38,7 +38,7 @@ Namespace Model.Providers
         ''' Rebuilds a type from XML through the model's factory, passing this object's Provider
         ''' along.
         ''' </summary>
-        Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.Notification.GeneralNotificationType
+        Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.Notification.GeneralNotificationType
             Return Model.Notification.GeneralNotificationType.FromXml(Me.Provider, currentElement)
         End Function
 

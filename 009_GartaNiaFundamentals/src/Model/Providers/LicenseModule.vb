@@ -19,7 +19,7 @@ Public MustInherit Class LicenseModule
     ''' <summary>
     ''' Returns Module items rather than LicenseModule rows.
     ''' </summary>
-    Public MustOverride Function LoadAllowedModules(ByVal licenseId As Integer, ByVal moduleId As Integer) As GartaNiaObjectList(Of Model.LicenseManager.Module)
+    Public MustOverride Function LoadAllowedModules(ByVal licenseId As Integer, ByVal moduleId As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.[Module])
 
     Public Sub New(ByVal provider As Provider)
         MyBase.New(provider)

@@ -26,7 +26,7 @@ Public MustInherit Class LinkedPicture
         MyBase.New(provider)
     End Sub
 
-    Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.LinkedPicture
+    Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.LinkedPicture
         Return Model.LinkedPicture.FromXml(Provider, currentElement)
     End Function
 End Class

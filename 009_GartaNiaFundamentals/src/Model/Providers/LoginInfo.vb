@@ -15,7 +15,7 @@ Public MustInherit Class LoginInfo
     ''' <summary>
     ''' Pass-through to the model's FromXml, with the provider from the base class.
     ''' </summary>
-    Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.LoginInfo
+    Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.LoginInfo
         Return Model.LoginInfo.FromXml(Provider, currentElement)
     End Function
 End Class

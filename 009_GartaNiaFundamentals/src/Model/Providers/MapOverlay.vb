@@ -15,7 +15,7 @@ Namespace Model.Providers
       MyBase.New(provider)
     End Sub
 
-    Public Overrides Function FromXml(currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.MapLocalization.MapOverlay
+    Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.MapLocalization.MapOverlay
       Return GartaNia.Fundamentals.Model.MapLocalization.MapOverlay.FromXml(Provider, currentElement)
     End Function
 

@@ -26,7 +26,7 @@ Namespace Model.Providers
       MyBase.New(provider)
     End Sub
 
-    Public Overrides Function FromXml(currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.MetaFormSkin
+    Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.MetaFormSkin
       Return GartaNia.Fundamentals.Model.MetaFormSkin.FromXml(Provider, currentElement)
     End Function
 

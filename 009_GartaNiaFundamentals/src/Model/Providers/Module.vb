@@ -4,11 +4,11 @@ Namespace Model.Providers
 ''' a variable of that name appears.
 ''' </summary>
 Public MustInherit Class [Module]
-    Inherits ProviderBase(Of Model.LicenseManager.Module)
+    Inherits ProviderBase(Of GartaNia.Fundamentals.Model.LicenseManager.[Module])
 
     Public MustOverride Function LoadById(ByVal moduleId As Integer) As GartaNia.Fundamentals.Model.LicenseManager.Module
-    Public MustOverride Function LoadAll() As GartaNiaObjectList(Of Model.LicenseManager.Module)
-    Public MustOverride Function LoadByLicenseId(ByVal licenseId As Integer) As GartaNiaObjectList(Of Model.LicenseManager.Module)
+    Public MustOverride Function LoadAll() As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.[Module])
+    Public MustOverride Function LoadByLicenseId(ByVal licenseId As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.[Module])
     Public MustOverride Function Save(ByVal [module] As GartaNia.Fundamentals.Model.LicenseManager.Module) As Integer
     Public MustOverride Sub Delete(ByVal moduleId As Integer)
     Public MustOverride Function InUse(ByVal moduleId As Integer) As Boolean

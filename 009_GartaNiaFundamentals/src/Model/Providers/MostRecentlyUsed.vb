@@ -70,7 +70,7 @@ Namespace Model.Providers
       MyBase.New(provider)
     End Sub
 
-    Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.UsageLists.MostRecentlyUsedBaseItem
+    Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.UsageLists.MostRecentlyUsedBaseItem
       Return GartaNia.Fundamentals.Model.UsageLists.MostRecentlyUsedBaseItem.FromXml(Provider, currentElement)
     End Function
 

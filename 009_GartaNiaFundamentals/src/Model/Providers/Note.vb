@@ -13,7 +13,7 @@ Namespace Model.Providers
       MyBase.New(provider)
     End Sub
 
-    Public Overrides Function FromXml(currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.Note
+    Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.Note
       Return GartaNia.Fundamentals.Model.Note.FromXml(Provider, currentElement)
     End Function
 

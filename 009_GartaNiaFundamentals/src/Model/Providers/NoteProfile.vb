@@ -12,7 +12,7 @@ Namespace Model.Providers
       MyBase.New(provider)
     End Sub
 
-    Public Overrides Function FromXml(currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.NoteProfile
+    Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.NoteProfile
       Return GartaNia.Fundamentals.Model.NoteProfile.FromXml(Provider, currentElement)
     End Function
 

@@ -58,7 +58,7 @@ Namespace Model.Providers
         ''' Rebuilds a notification from XML through the model's factory, passing this object's
         ''' Provider along.
         ''' </summary>
-        Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.Notification.Notification
+        Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.Notification.Notification
             Return Model.Notification.Notification.FromXml(Me.Provider, currentElement)
         End Function
 

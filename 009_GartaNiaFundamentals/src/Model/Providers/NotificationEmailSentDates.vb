@@ -27,7 +27,7 @@ Namespace Model.Providers
         ''' Rebuilds an entry from XML through the model's factory, passing this object's Provider
         ''' along.
         ''' </summary>
-        Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.Notification.NotificationEmailSentDates
+        Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.Notification.NotificationEmailSentDates
             Return Model.Notification.NotificationEmailSentDates.FromXml(Me.Provider, currentElement)
         End Function
 

@@ -18,7 +18,7 @@ Namespace Model.Providers
 
         Public MustOverride Function LoadFolders() As GartaNiaDictionary(Of Model.Notification.NotificationFolder.FolderTypes, Model.Notification.NotificationFolder)
 
-        Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.Notification.NotificationFolder
+        Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.Notification.NotificationFolder
             ' Passes this object's Provider to the model's factory, so the rebuilt folder receives
             ' the same provider.
             Return Model.Notification.NotificationFolder.FromXml(Me.Provider, currentElement)

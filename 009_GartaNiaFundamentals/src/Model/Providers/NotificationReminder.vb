@@ -42,7 +42,7 @@ Namespace Model.Providers
         ''' Rebuilds a reminder from XML through the model's factory, passing this object's Provider
         ''' along.
         ''' </summary>
-        Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.Notification.NotificationReminder
+        Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.Notification.NotificationReminder
             Return Model.Notification.NotificationReminder.FromXml(Me.Provider, currentElement)
         End Function
 

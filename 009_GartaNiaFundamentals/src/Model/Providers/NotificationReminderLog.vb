@@ -28,7 +28,7 @@ Namespace Model.Providers
         ''' Rebuilds a log entry from XML through the model's factory, passing this object's
         ''' Provider along.
         ''' </summary>
-        Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.Notification.NotificationReminderLog
+        Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.Notification.NotificationReminderLog
             Return Model.Notification.NotificationReminderLog.FromXml(Me.Provider, currentElement)
         End Function
 

@@ -44,7 +44,7 @@ Namespace Model.Providers
         ''' Rebuilds a folder from XML through the model's factory, passing this object's Provider
         ''' along.
         ''' </summary>
-        Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.OUFolder
+        Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.OUFolder
             Return GartaNia.Fundamentals.Model.OUFolder.FromXml(Me.Provider, currentElement)
         End Function
 

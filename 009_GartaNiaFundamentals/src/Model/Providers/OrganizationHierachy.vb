@@ -130,7 +130,7 @@ Namespace Model.Providers
         ''' Uses OrganizationItem's factory, with the result typed as HierarchyItem to match the
         ''' base's type argument.
         ''' </summary>
-        Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As HierarchyItem
+        Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As HierarchyItem
             Return HierachyItems.Organization.OrganizationItem.FromXml(Me.Provider, currentElement)
         End Function
 

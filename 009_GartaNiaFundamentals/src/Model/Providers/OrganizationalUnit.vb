@@ -65,7 +65,7 @@ Namespace Model.Providers
         ''' Rebuilds a unit from XML through the model's factory, passing this object's Provider
         ''' along.
         ''' </summary>
-        Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.OrganizationalUnit
+        Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.OrganizationalUnit
             Return GartaNia.Fundamentals.Model.OrganizationalUnit.FromXml(Me.Provider, currentElement)
         End Function
 

@@ -30,7 +30,7 @@ Namespace Model.Providers
         ''' Rebuilds an exclusion from XML through the model's factory, passing this object's
         ''' Provider along.
         ''' </summary>
-        Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.Outlook.OutlookExclusion
+        Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.Outlook.OutlookExclusion
             Return Model.Outlook.OutlookExclusion.FromXml(Me.Provider, currentElement)
         End Function
 

@@ -26,7 +26,7 @@ Namespace Model.Providers
         ''' Rebuilds the licence info from XML through the model's factory, passing this object's
         ''' Provider along.
         ''' </summary>
-        Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.OutlookLicenseInfo
+        Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.OutlookLicenseInfo
 
             Return Model.OutlookLicenseInfo.FromXml(Me.Provider, currentElement)
 

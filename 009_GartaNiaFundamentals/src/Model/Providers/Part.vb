@@ -46,11 +46,11 @@ Namespace Model.Providers
         ''' <summary>
         ''' Passes an empty name. The overload below passes the caller's name through unchanged.
         ''' </summary>
-        Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.Part.Part
+        Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.Part.Part
             Return GartaNia.Fundamentals.Model.Part.Part.FromXml(Me.Provider, currentElement, "")
         End Function
 
-        Public Overloads Function FromXml(ByVal currentElement As Xml.XmlElement, ByVal name As String) As GartaNia.Fundamentals.Model.Part.Part
+        Public Overloads Function FromXml(ByVal currentElement As System.Xml.XmlElement, ByVal name As String) As GartaNia.Fundamentals.Model.Part.Part
             Return GartaNia.Fundamentals.Model.Part.Part.FromXml(Me.Provider, currentElement, name)
         End Function
 
@@ -58,11 +58,11 @@ Namespace Model.Providers
         ''' The basic variant follows the same rule, with an empty name here and the caller's name
         ''' in the overload.
         ''' </summary>
-        Public Overrides Function FromXml_Basic(currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.Part.Part
+        Public Overrides Function FromXml_Basic(currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.Part.Part
             Return GartaNia.Fundamentals.Model.Part.Part.FromXml_Basic(Me.Provider, currentElement, "")
         End Function
 
-        Public Overloads Function FromXml_Basic(ByVal currentElement As Xml.XmlElement, ByVal name As String) As GartaNia.Fundamentals.Model.Part.Part
+        Public Overloads Function FromXml_Basic(ByVal currentElement As System.Xml.XmlElement, ByVal name As String) As GartaNia.Fundamentals.Model.Part.Part
             Return Fundamentals.Model.Part.Part.FromXml_Basic(Me.Provider, currentElement, name)
         End Function
 #End Region

@@ -64,7 +64,7 @@ Namespace Model.Providers
             MyBase.New(provider)
         End Sub
 
-        Public Overrides Function FromXml(currentElement As Xml.XmlElement) As Model.Permission.Permission
+        Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As Model.Permission.Permission
             Return Model.Permission.Permission.FromXml(Provider, currentElement)
         End Function
 

@@ -80,7 +80,7 @@ Namespace Model.Providers
         ''' <para>The return element can either be equal to the parameter or replaced with a new persistent element.</para>
         ''' </summary>
         ''' <remarks></remarks>
-        Public Overridable Function FromXml(ByVal currentElement As Xml.XmlElement) As O
+        Public Overridable Function FromXml(ByVal currentElement As System.Xml.XmlElement) As O
             ' The element name must equal the simple type name of O, without namespace; for O =
             ' Model.Permission.Role the element must be <Role>.
             If currentElement.Name <> GetType(O).Name Then Throw New Exception(String.Format("The object {0} was called with a xml element that was not valid", Me.GetType.Name))
@@ -95,7 +95,7 @@ Namespace Model.Providers
         ''' <param name="currentElement">The XmlElement containing the data for the object to be created</param>
         ''' <returns>A created object of the type needing initialization, but it will only have some properties pre-loaded</returns>
         ''' <remarks></remarks>
-        Public Overridable Function FromXml_Basic(currentElement As Xml.XmlElement) As O
+        Public Overridable Function FromXml_Basic(currentElement As System.Xml.XmlElement) As O
             If currentElement.Name <> GetType(O).Name Then Throw New Exception(String.Format("The object {0} was called with a xml element that was not valid", Me.GetType.Name))
             Dim result As O
             ' Some code overridden in the subclass
@@ -105,7 +105,7 @@ Namespace Model.Providers
         ''' <summary>
         ''' The default ignores version and reads the element as ordinary XML.
         ''' </summary>
-        Public Overridable Function FromUserFriendlyXml(ByVal currentElement As Xml.XmlElement, version As String) As O
+        Public Overridable Function FromUserFriendlyXml(ByVal currentElement As System.Xml.XmlElement, version As String) As O
             Return FromXml(currentElement)
         End Function
 
@@ -117,10 +117,10 @@ Namespace Model.Providers
         ''' <para>The return element will contain the objects information in the persisence storage.</para>
         ''' </summary>
         ''' <remarks></remarks>
-        Public Overridable Function ToXml(ByVal [object] As O, ByVal parentElement As Xml.XmlElement) As Xml.XmlElement
+        Public Overridable Function ToXml(ByVal [object] As O, ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
             ' Uses the same simple type name that FromXml checks, so output of ToXml passes that
             ' check.
-            Dim currentElement As Xml.XmlElement = parentElement.OwnerDocument.CreateElement(GetType(O).Name)
+            Dim currentElement As System.Xml.XmlElement = parentElement.OwnerDocument.CreateElement(GetType(O).Name)
             parentElement.AppendChild(currentElement)
             Return currentElement
         End Function
@@ -147,7 +147,7 @@ Namespace Model.Providers
             Dim xmlDocument As Xml.XmlDocument = New Xml.XmlDocument
             ' Fixed wrapper root "object"; the FromXmlDocument members read from beneath it, so
             ' the two names must stay in step.
-            Dim parentElement As Xml.XmlElement = xmlDocument.CreateElement("object")
+            Dim parentElement As System.Xml.XmlElement = xmlDocument.CreateElement("object")
             xmlDocument.AppendChild(parentElement)
             ToXml([object], parentElement)
             Return xmlDocument
@@ -156,38 +156,38 @@ Namespace Model.Providers
         Public Overridable Function FromXmlDocument(xmlDocument As Xml.XmlDocument) As O
             ' Only the first element under the root is read and further siblings are ignored;
             ' without such an element currentElement is Nothing.
-            Dim currentElement = TryCast(xmlDocument.SelectSingleNode("/object/*"), Xml.XmlElement)
+            Dim currentElement = TryCast(xmlDocument.SelectSingleNode("/object/*"), System.Xml.XmlElement)
             Return FromXml(currentElement)
         End Function
 
         Public Overridable Function FromUserFriendlyXmlDocument(xmlDocument As Xml.XmlDocument, version As String) As O
-            Dim currentElement = TryCast(xmlDocument.SelectSingleNode("/object/*"), Xml.XmlElement)
+            Dim currentElement = TryCast(xmlDocument.SelectSingleNode("/object/*"), System.Xml.XmlElement)
             Return FromUserFriendlyXml(currentElement, version)
         End Function
 
-        Public Overridable Function ListFromXml(ByVal currentElement As Xml.XmlElement) As GartaNiaObjectList(Of O)
+        Public Overridable Function ListFromXml(ByVal currentElement As System.Xml.XmlElement) As GartaNiaObjectList(Of O)
             ' The default list name is the type name plus "List", e.g. "RoleList", matching what
             ' ListToXml writes.
             Return ListFromXml(currentElement, GetType(O).Name & "List")
         End Function
 
-        Public Overridable Function ListFromXml(ByVal currentElement As Xml.XmlElement, ByVal name As String) As GartaNiaObjectList(Of O)
+        Public Overridable Function ListFromXml(ByVal currentElement As System.Xml.XmlElement, ByVal name As String) As GartaNiaObjectList(Of O)
             Dim list As GartaNiaObjectList(Of O) = New GartaNiaObjectList(Of O)
             ' A mismatched name yields an empty list rather than an exception, unlike FromXml.
             If currentElement.Name = name Then
                 ' Every child must be an element because the loop variable is typed XmlElement;
                 ' each child then goes through FromXml.
-                For Each c As Xml.XmlElement In currentElement.ChildNodes
+                For Each c As System.Xml.XmlElement In currentElement.ChildNodes
                     list.Add(FromXml(c))
                 Next
             End If
             Return list
         End Function
 
-        Public Overridable Function ListToXml(ByVal list As GartaNiaObjectList(Of O), ByVal parentElement As Xml.XmlElement) As Xml.XmlElement
+        Public Overridable Function ListToXml(ByVal list As GartaNiaObjectList(Of O), ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
             ' One wrapper element with one child per item in list order; an empty list gives an
             ' empty wrapper.
-            Dim currentElement As Xml.XmlElement = parentElement.OwnerDocument.CreateElement(GetType(O).Name & "List")
+            Dim currentElement As System.Xml.XmlElement = parentElement.OwnerDocument.CreateElement(GetType(O).Name & "List")
             parentElement.AppendChild(currentElement)
             For Each item As O In list
                 ToXml(item, currentElement)
@@ -207,7 +207,7 @@ Namespace Model.Providers
 
         Public Overridable Function ListToXmlDocument(list As GartaNiaObjectList(Of O)) As Xml.XmlDocument
             Dim xmlDocument As Xml.XmlDocument = New Xml.XmlDocument
-            Dim parentElement As Xml.XmlElement = xmlDocument.CreateElement("object")
+            Dim parentElement As System.Xml.XmlElement = xmlDocument.CreateElement("object")
             xmlDocument.AppendChild(parentElement)
             ListToXml(list, parentElement)
             Return xmlDocument
@@ -216,7 +216,7 @@ Namespace Model.Providers
         Public Overridable Function ListFromXmlDocument(xmlDocument As Xml.XmlDocument) As GartaNiaObjectList(Of O)
             ' Reads with the default list name, so a list written under a custom name comes back
             ' empty.
-            Dim currentElement = TryCast(xmlDocument.SelectSingleNode("/object/*"), Xml.XmlElement)
+            Dim currentElement = TryCast(xmlDocument.SelectSingleNode("/object/*"), System.Xml.XmlElement)
             Return ListFromXml(currentElement)
         End Function
 

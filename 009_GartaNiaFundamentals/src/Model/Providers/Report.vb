@@ -40,7 +40,7 @@ Public MustInherit Class Report
     ''' <summary>
     ''' Pass-through to the model's FromXml, with the provider from the base class.
     ''' </summary>
-    Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.LicenseManager.Reporting.Report
+    Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.LicenseManager.Reporting.Report
         Return GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report.FromXml(Provider, currentElement)
     End Function
 End Class

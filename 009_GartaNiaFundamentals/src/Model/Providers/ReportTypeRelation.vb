@@ -14,7 +14,7 @@ Public MustInherit Class ReportTypeRelation
         MyBase.New(provider)
     End Sub
 
-    Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.LicenseManager.Reporting.ReportTypeRelation
+    Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.LicenseManager.Reporting.ReportTypeRelation
         Return Model.LicenseManager.Reporting.ReportTypeRelation.FromXml(Provider, currentElement)
     End Function
 End Class

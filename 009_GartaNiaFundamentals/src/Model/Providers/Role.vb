@@ -158,7 +158,7 @@ Namespace Model.Providers
         ''' Passes this provider to Model.Permission.Role.FromXml; the base element-name check is
         ''' not applied.
         ''' </summary>
-        Public Overrides Function FromXml(currentElement As Xml.XmlElement) As Model.Permission.Role
+        Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As Model.Permission.Role
             Return Model.Permission.Role.FromXml(Provider, currentElement)
         End Function
     End Class

@@ -12,7 +12,7 @@ Namespace Model.Providers
          MyBase.New(provider)
       End Sub
 
-      Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.SearchLogItem
+      Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.SearchLogItem
          Return Model.SearchLogItem.FromXml(Provider, currentElement)
       End Function
 

@@ -10,7 +10,7 @@ Namespace Model.Providers
          MyBase.New(provider)
       End Sub
 
-      Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.SearchResultView
+      Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.SearchResultView
          Return Model.SearchResultView.FromXml(Provider, currentElement)
       End Function
 
@@ -58,7 +58,7 @@ Namespace Model.Providers
          MyBase.New(provider)
       End Sub
 
-      Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.SearchResultViewColumn
+      Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.SearchResultViewColumn
          Return Model.SearchResultViewColumn.FromXml(Provider, currentElement)
       End Function
 

@@ -17,7 +17,7 @@ Namespace Model.Providers
             MyBase.New(provider)
         End Sub
 
-        Public Overrides Function FromXml(currentElement As Xml.XmlElement) As Model.DigitalPost.SubscriptionInfo
+        Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As Model.DigitalPost.SubscriptionInfo
             Return Model.DigitalPost.SubscriptionInfo.FromXml(Provider, currentElement)
         End Function
     End Class

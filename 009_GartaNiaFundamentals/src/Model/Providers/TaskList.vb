@@ -43,7 +43,7 @@ Namespace Model.Providers
         ''' Rebuilds a task list from XML through the model's factory, passing this object's
         ''' Provider along.
         ''' </summary>
-        Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.Notification.TaskList
+        Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.Notification.TaskList
             Return Model.Notification.TaskList.FromXml(Me.Provider, currentElement)
         End Function
 

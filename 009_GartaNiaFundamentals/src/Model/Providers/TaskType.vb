@@ -45,7 +45,7 @@ Namespace Model.Providers
         ''' Rebuilds a task type from XML through the model's factory, passing this object's
         ''' Provider along.
         ''' </summary>
-        Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.Notification.TaskType
+        Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.Notification.TaskType
             Return Model.Notification.TaskType.FromXml(Me.Provider, currentElement)
         End Function
 

@@ -18,7 +18,7 @@ Namespace Model.Providers
     Public Sub New(ByVal provider As Provider)
       MyBase.New(provider)
     End Sub
-    Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.TemplateFolder
+    Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.TemplateFolder
       Return GartaNia.Fundamentals.Model.TemplateFolder.FromXml(Provider, currentElement)
     End Function
   End Class

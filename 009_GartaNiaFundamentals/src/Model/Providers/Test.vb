@@ -14,7 +14,7 @@ Namespace Model.Providers
     Public Sub New(ByVal provider As Provider)
       MyBase.New(provider)
     End Sub
-    Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.Test
+    Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.Test
       Return GartaNia.Fundamentals.Model.Test.FromXml(Provider, currentElement)
     End Function
 

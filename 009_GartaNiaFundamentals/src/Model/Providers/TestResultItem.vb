@@ -16,7 +16,7 @@ Public MustInherit Class TestResultItem
     ''' <summary>
     ''' Pass-through to the model's FromXml, with the provider from the base class.
     ''' </summary>
-    Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.LicenseManager.TestResultItem
+    Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.LicenseManager.TestResultItem
         Return GartaNia.Fundamentals.Model.LicenseManager.TestResultItem.FromXml(Provider, currentElement)
     End Function
 

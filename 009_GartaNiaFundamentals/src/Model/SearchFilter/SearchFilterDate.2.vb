@@ -62,8 +62,8 @@ Namespace Model.SearchFilter
     ''' The base class writes the shared attributes first. The time period is then stored as one
     ''' string attribute, which FromXml prefers over the flat date attributes.
     ''' </summary>
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-      Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+      Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
       SetAttribute(currentElement, "customTimePeriod", CustomTimePeriod.ToXmlString())
 
@@ -73,7 +73,7 @@ Namespace Model.SearchFilter
     ''' <summary>
     ''' currentElement must not be Nothing. Only provider is checked before its attributes are read.
     ''' </summary>
-    Public Overloads Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As SearchFilterDateCheckOut
+    Public Overloads Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As SearchFilterDateCheckOut
       If provider Is Nothing Then
         Throw New ArgumentNullException(NameOf(provider))
       End If
@@ -173,8 +173,8 @@ Namespace Model.SearchFilter
       End Get
     End Property
 
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-      Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+      Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
       SetAttribute(currentElement, "customTimePeriod", CustomTimePeriod.ToXmlString())
 
@@ -185,7 +185,7 @@ Namespace Model.SearchFilter
     ''' Loads the same three XML shapes as SearchFilterDateCheckOut.FromXml, with the same fallbacks
     ''' for empty dates and a bad dateInterval.
     ''' </summary>
-    Public Overloads Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As SearchFilterDateCreated
+    Public Overloads Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As SearchFilterDateCreated
       If provider Is Nothing Then
         Throw New ArgumentNullException(NameOf(provider))
       End If
@@ -275,8 +275,8 @@ Namespace Model.SearchFilter
       End Get
     End Property
 
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-      Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+      Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
       SetAttribute(currentElement, "customTimePeriod", CustomTimePeriod.ToXmlString())
 
@@ -287,7 +287,7 @@ Namespace Model.SearchFilter
     ''' Loads the same three XML shapes as the other date filters; a saved customTimePeriod wins
     ''' over the flat attributes.
     ''' </summary>
-    Public Overloads Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As SearchFilterDateModified
+    Public Overloads Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As SearchFilterDateModified
       If provider Is Nothing Then
         Throw New ArgumentNullException(NameOf(provider))
       End If
@@ -376,8 +376,8 @@ Namespace Model.SearchFilter
       End Get
     End Property
 
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-      Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+      Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
       SetAttribute(currentElement, "customTimePeriod", CustomTimePeriod.ToXmlString())
 
@@ -388,7 +388,7 @@ Namespace Model.SearchFilter
     ''' Loads the same three XML shapes as the other date filters. An element with none of them
     ''' yields a cleared period.
     ''' </summary>
-    Public Overloads Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As SearchFilterDatePublished
+    Public Overloads Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As SearchFilterDatePublished
       If provider Is Nothing Then
         Throw New ArgumentNullException(NameOf(provider))
       End If
@@ -477,8 +477,8 @@ Namespace Model.SearchFilter
       End Get
     End Property
 
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-      Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+      Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
       SetAttribute(currentElement, "customTimePeriod", CustomTimePeriod.ToXmlString())
 
@@ -489,7 +489,7 @@ Namespace Model.SearchFilter
     ''' Loads the same three XML shapes as the other date filters, with -1 as the interval when
     ''' dateInterval cannot be applied.
     ''' </summary>
-    Public Overloads Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As SearchFilterDateTaken
+    Public Overloads Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As SearchFilterDateTaken
       If provider Is Nothing Then
         Throw New ArgumentNullException(NameOf(provider))
       End If
@@ -566,8 +566,8 @@ Namespace Model.SearchFilter
       End Get
     End Property
 
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-      Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+      Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
       ' Position and removability are written here so FromXml can restore them from this element.
       SetAttribute(currentElement, "filterPosition", FilterPosition)
@@ -582,7 +582,7 @@ Namespace Model.SearchFilter
       Return currentElement
     End Function
 
-    Public Overloads Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As SearchFilterDeletedBy
+    Public Overloads Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As SearchFilterDeletedBy
       If provider Is Nothing Then
         Throw New ArgumentNullException(NameOf(provider))
       End If
@@ -665,8 +665,8 @@ Namespace Model.SearchFilter
       End Get
     End Property
 
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-      Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+      Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
       SetAttribute(currentElement, "customTimePeriod", CustomTimePeriod.ToXmlString())
 
@@ -677,7 +677,7 @@ Namespace Model.SearchFilter
     ''' Loads the same three XML shapes as the other date filters, with Date.MinValue for an empty
     ''' startDate or endDate.
     ''' </summary>
-    Public Overloads Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As SearchFilterDeletedDate
+    Public Overloads Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As SearchFilterDeletedDate
       If provider Is Nothing Then
         Throw New ArgumentNullException(NameOf(provider))
       End If

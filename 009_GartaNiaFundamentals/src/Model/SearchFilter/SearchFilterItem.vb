@@ -979,7 +979,7 @@ Done:
         End Function
 
         ''' <returns>Nothing for Obsolete SearchFilterItems</returns>
-        Public Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As SearchFilterItem
+        Public Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As SearchFilterItem
             ' Obsolete names return Nothing before matching and are not logged. Names not in the
             ' list below are logged and also return Nothing. An element name must equal the filter
             ' class name.
@@ -1130,10 +1130,10 @@ Done:
         ''' Nothing results and keys already in the dictionary are logged and skipped. The
         ''' showFilter attribute gives each value.
         ''' </summary>
-        Public Shared Function FromXmlToDictionary(provider As Provider, currentElement As Xml.XmlElement, name As String) As GartaNiaDictionary(Of SearchFilterItem, Boolean)
+        Public Shared Function FromXmlToDictionary(provider As Provider, currentElement As System.Xml.XmlElement, name As String) As GartaNiaDictionary(Of SearchFilterItem, Boolean)
             Dim resultDictionary As New GartaNiaDictionary(Of SearchFilterItem, Boolean)
-            For Each searchFilterElement As Xml.XmlElement In currentElement.GetElementsByTagName(name)
-                For Each itemElement As Xml.XmlElement In searchFilterElement.ChildNodes
+            For Each searchFilterElement As System.Xml.XmlElement In currentElement.GetElementsByTagName(name)
+                For Each itemElement As System.Xml.XmlElement In searchFilterElement.ChildNodes
                     If Not ObsoleteSearchFilterItemNameList.Contains(itemElement.Name) Then
 
                         Dim filterItem As SearchFilterItem = SearchFilterItem.FromXml(provider, itemElement)
@@ -1165,12 +1165,12 @@ Done:
         ''' "showFilter" attribute name must match the one read by FromXmlToDictionary for a round
         ''' trip.
         ''' </summary>
-        Public Shared Function FromDictionaryToXml(parentElement As Xml.XmlElement, itemDictionary As GartaNiaDictionary(Of SearchFilterItem, Boolean), name As String) As Xml.XmlElement
-            Dim currentElement As Xml.XmlElement = parentElement.OwnerDocument.CreateElement(name)
+        Public Shared Function FromDictionaryToXml(parentElement As System.Xml.XmlElement, itemDictionary As GartaNiaDictionary(Of SearchFilterItem, Boolean), name As String) As System.Xml.XmlElement
+            Dim currentElement As System.Xml.XmlElement = parentElement.OwnerDocument.CreateElement(name)
             parentElement.AppendChild(currentElement)
 
             For Each item As SearchFilterItem In itemDictionary.Keys
-                Dim itemElement As Xml.XmlElement = item.ToXml(currentElement)
+                Dim itemElement As System.Xml.XmlElement = item.ToXml(currentElement)
                 item.SetAttribute(itemElement, "showFilter", itemDictionary(item))
             Next
 

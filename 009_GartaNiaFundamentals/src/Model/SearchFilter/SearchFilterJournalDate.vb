@@ -62,7 +62,7 @@ Namespace Model.SearchFilter
 #Region "Serialization"
 
     Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
-      Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+      Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
       ' The whole period is written as one attribute; FromXml prefers it over the older per-date
       ' attributes.
       SetAttribute(currentElement, "customTimePeriod", CustomTimePeriod.ToXmlString())

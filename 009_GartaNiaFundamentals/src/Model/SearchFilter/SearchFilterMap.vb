@@ -76,7 +76,7 @@ Namespace Model.SearchFilter
 #Region "Serialization"
 
     Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
-      Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+      Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
       ' These attributes mirror exactly what FromXml reads back.
       SetAttribute(currentElement, "filterPosition", FilterPosition)
       SetAttribute(currentElement, "removable", Removable)

@@ -287,8 +287,8 @@ Namespace Model.Signing
     ''' The envelope and document are written only when already cached, and tabs only when there are
     ''' any. Processing fields, content, and the two display flags are not written.
     ''' </summary>
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-      Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+      Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
       SetAttribute(currentElement, "internalEnvelopeId", InternalEnvelopeId)
       SetAttribute(currentElement, "envelopeId", EnvelopeId)
@@ -314,7 +314,7 @@ Namespace Model.Signing
 
       Return currentElement
     End Function
-    Public Overloads Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As EnvelopeDocument
+    Public Overloads Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As EnvelopeDocument
       ' The element name must match the class name exactly.
       If currentElement.Name <> GetType(EnvelopeDocument).Name Then Throw New ArgumentException($"The tag name of the current element in the XML is not correct. Expected: {GetType(EnvelopeDocument).Name}. Was {currentElement.Name}.")
 

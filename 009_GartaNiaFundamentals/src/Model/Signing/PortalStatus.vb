@@ -42,9 +42,9 @@ Namespace Model.Signing
 			MyBase.New(Nothing)
 		End Sub
 
-		Public Overrides Function ToXml(ByVal parentElement As Xml.XmlElement) As Xml.XmlElement
+		Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
 
-			Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+			Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
 			' The code is stored as the enum's integer, so renumbering SigningPortalStatus changes
 			' how existing XML reads back.
@@ -75,11 +75,11 @@ Namespace Model.Signing
 			xmlDocument.LoadXml(xmlString)
 			' The status element must be the first child of a root named "object". Otherwise
 			' TryCast yields Nothing, which FromXml cannot read.
-			Return FromXml(TryCast(xmlDocument.SelectSingleNode("/object/*"), Xml.XmlElement))
+			Return FromXml(TryCast(xmlDocument.SelectSingleNode("/object/*"), System.Xml.XmlElement))
 
 		End Function
 
-		Public Shared Function FromXml(ByVal currentElement As Xml.XmlElement) As PortalStatus
+		Public Shared Function FromXml(ByVal currentElement As System.Xml.XmlElement) As PortalStatus
 
 			Dim instance As New PortalStatus()
 

@@ -181,9 +181,9 @@ Namespace Model.Signing
 			Return False
 		End Function
 
-		Public Overrides Function ToXml(ByVal parentElement As Xml.XmlElement) As Xml.XmlElement
+		Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
 
-			Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+			Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
 			SetAttribute(currentElement, "startedDateFrom", StartedDateFrom)
 			SetAttribute(currentElement, "startedDateTo", StartedDateTo)
@@ -201,7 +201,7 @@ Namespace Model.Signing
 
 		End Function
 
-		Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As Xml.XmlElement) As SearchQuery
+		Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As System.Xml.XmlElement) As SearchQuery
 
 			Dim instance As New SearchQuery(provider)
 

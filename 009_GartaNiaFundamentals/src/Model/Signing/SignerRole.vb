@@ -262,7 +262,7 @@ Namespace Model.Signing
     ''' Writes only this record's own attributes. The nested roleType and linkedPicker elements are
     ''' left out, unlike in ToXml.
     ''' </summary>
-    Public Overrides Function ToXmlForObjectAlteredCheck(parentElement As Xml.XmlElement) As Xml.XmlElement
+    Public Overrides Function ToXmlForObjectAlteredCheck(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
       Dim element = MyBase.ToXml(parentElement)
       SetAttribute(element, "roleId", Me.RoleId)
       SetAttribute(element, "roleTypeId", Me.RoleTypeId)
@@ -274,7 +274,7 @@ Namespace Model.Signing
       SetAttribute(element, "digitalValidationType", Me.DigitalValidationType)
     End Function
 
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
       Dim element = MyBase.ToXml(parentElement)
       SetAttribute(element, "roleId", Me.RoleId)
       SetAttribute(element, "roleTypeId", Me.RoleTypeId)

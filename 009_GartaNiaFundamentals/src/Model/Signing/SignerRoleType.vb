@@ -68,7 +68,7 @@ Namespace Model.Signing
     ''' The flags, language and message id are written only when the type has a name. An unnamed
     ''' type writes only roleTypeId, so those fields are not carried through the XML.
     ''' </summary>
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
       Dim element = MyBase.ToXml(parentElement)
       SetAttribute(element, "roleTypeId", Me.RoleTypeId)
       If Not String.IsNullOrEmpty(Me.RoleTypeName) Then

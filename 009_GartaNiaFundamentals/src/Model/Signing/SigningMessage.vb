@@ -44,7 +44,7 @@ Namespace Model.Signing
 #End Region
 
 #Region " Methods "
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
       Dim element = MyBase.ToXml(parentElement)
       SetAttribute(element, "messageId", Me.MessageId)
       SetAttribute(element, "messageType", CInt(Me.MessageTypeId))

@@ -18,9 +18,9 @@ Namespace Model.Users
 		Private _DisplayName As String = ""
 		Private _Account As String
 		Private _Domain As String
-		Private _Phones As GartaNiaObjectList(Of Model.Phone)
-		Private _Addresses As GartaNiaObjectList(Of Model.Address)
-		Private _EmailAddresses As GartaNiaObjectList(Of Model.EmailAddress)
+		Private _Phones As GartaNiaObjectList(Of Model.Users.Phone)
+		Private _Addresses As GartaNiaObjectList(Of Model.Users.Address)
+		Private _EmailAddresses As GartaNiaObjectList(Of Model.Users.EmailAddress)
 
 		Private _Initials As String
 		Private _FirstName As String
@@ -122,57 +122,57 @@ Namespace Model.Users
 		''' used, so this getter never returns Nothing. Assigning Nothing makes the next read load
 		''' again.
 		''' </summary>
-		Public Property Phones() As GartaNiaObjectList(Of Model.Phone)
+		Public Property Phones() As GartaNiaObjectList(Of Model.Users.Phone)
 			Get
 				If _Phones Is Nothing Then
 					_Phones = Provider.Phone.LoadByParent(Enums.TableId.Users, UserId)
 				End If
 
 				If _Phones Is Nothing Then
-					_Phones = New GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.Phone)
+					_Phones = New GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.Users.Phone)
 				End If
 
 				Return _Phones
 			End Get
-			Set(ByVal value As GartaNiaObjectList(Of Model.Phone))
+			Set(ByVal value As GartaNiaObjectList(Of Model.Users.Phone))
 				_Phones = value
 			End Set
 		End Property
 		''' <summary>
 		''' Same lazy rule as Phones: loaded once, never Nothing on read.
 		''' </summary>
-		Public Property Addresses() As GartaNiaObjectList(Of Model.Address)
+		Public Property Addresses() As GartaNiaObjectList(Of Model.Users.Address)
 			Get
 				If _Addresses Is Nothing Then
 					_Addresses = Provider.Address.LoadByParent(Enums.TableId.Users, UserId)
 				End If
 
 				If _Addresses Is Nothing Then
-					_Addresses = New GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.Address)
+					_Addresses = New GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.Users.Address)
 				End If
 
 				Return _Addresses
 			End Get
-			Set(ByVal value As GartaNiaObjectList(Of Model.Address))
+			Set(ByVal value As GartaNiaObjectList(Of Model.Users.Address))
 				_Addresses = value
 			End Set
 		End Property
 		''' <summary>
 		''' Same lazy rule as Phones: loaded once, never Nothing on read.
 		''' </summary>
-		Public Property EmailAddresses() As GartaNiaObjectList(Of Model.EmailAddress)
+		Public Property EmailAddresses() As GartaNiaObjectList(Of Model.Users.EmailAddress)
 			Get
 				If _EmailAddresses Is Nothing Then
 					_EmailAddresses = Provider.EmailAddress.LoadByParent(Enums.TableId.Users, UserId, False)
 				End If
 
 				If _EmailAddresses Is Nothing Then
-					_EmailAddresses = New GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.EmailAddress)
+					_EmailAddresses = New GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.Users.EmailAddress)
 				End If
 
 				Return _EmailAddresses
 			End Get
-			Set(ByVal value As GartaNiaObjectList(Of Model.EmailAddress))
+			Set(ByVal value As GartaNiaObjectList(Of Model.Users.EmailAddress))
 				_EmailAddresses = value
 			End Set
 		End Property
@@ -180,9 +180,9 @@ Namespace Model.Users
 		''' Returns the first address flagged Primary. Returns Nothing when none is flagged,
 		''' including when the list is empty. Reading this triggers the Addresses load.
 		''' </summary>
-		Public ReadOnly Property PrimaryAddress() As Model.Address
+		Public ReadOnly Property PrimaryAddress() As Model.Users.Address
 			Get
-				For Each item As GartaNia.Fundamentals.Model.Address In Addresses
+				For Each item As GartaNia.Fundamentals.Model.Users.Address In Addresses
 					If item.Primary = True Then
 						PrimaryAddress = item
 						Return PrimaryAddress
@@ -193,9 +193,9 @@ Namespace Model.Users
 		''' <summary>
 		''' First phone flagged Primary, or Nothing when none is. Triggers the Phones load.
 		''' </summary>
-		Public ReadOnly Property PrimaryPhoneNumber() As Model.Phone
+		Public ReadOnly Property PrimaryPhoneNumber() As Model.Users.Phone
 			Get
-				For Each item As GartaNia.Fundamentals.Model.Phone In Phones
+				For Each item As GartaNia.Fundamentals.Model.Users.Phone In Phones
 					If item.Primary = True Then
 						PrimaryPhoneNumber = item
 						Return PrimaryPhoneNumber
@@ -206,9 +206,9 @@ Namespace Model.Users
 		''' <summary>
 		''' First email flagged Primary, or Nothing when none is. Triggers the EmailAddresses load.
 		''' </summary>
-		Public ReadOnly Property PrimaryEmailAddress() As Model.EmailAddress
+		Public ReadOnly Property PrimaryEmailAddress() As Model.Users.EmailAddress
 			Get
-				For Each item As GartaNia.Fundamentals.Model.EmailAddress In EmailAddresses
+				For Each item As GartaNia.Fundamentals.Model.Users.EmailAddress In EmailAddresses
 					If item.Primary = True Then
 						PrimaryEmailAddress = item
 						Return PrimaryEmailAddress

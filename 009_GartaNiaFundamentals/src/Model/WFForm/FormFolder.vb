@@ -291,8 +291,8 @@ Namespace Model.WFForm
     ''' Attribute names here must match those read in FromXml. "LastEditedByDisplayName" starts with
     ''' a capital letter on both sides, and changing only one side loses that value on load.
     ''' </summary>
-    Public Overrides Function ToXml(ByVal parentElement As Xml.XmlElement) As Xml.XmlElement
-      Dim Element As Xml.XmlElement = MyBase.ToXml(parentElement)
+    Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+      Dim Element As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
       SetAttribute(Element, "formFolderId", FormFolderId)
       SetAttribute(Element, "name", _Name)
@@ -317,7 +317,7 @@ Namespace Model.WFForm
       Return Element
     End Function
 
-    Public Shared Function FromXml(provider As Provider, ByVal currentElement As Xml.XmlElement) As FormFolder
+    Public Shared Function FromXml(provider As Provider, ByVal currentElement As System.Xml.XmlElement) As FormFolder
       ' Only an element named exactly like the class is accepted.
       If currentElement.Name <> GetType(FormFolder).Name Then
         Throw New ArgumentException(String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", GetType(FormFolder).Name, currentElement.Name))

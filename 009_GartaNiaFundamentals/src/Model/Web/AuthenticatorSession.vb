@@ -41,10 +41,10 @@ Namespace Model.Web
         End Function
 
 
-        Public Overrides Function ToXml(parentElement As Xml.XmlElement) As System.Xml.XmlElement
+        Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
             ' The base element is built first so these attributes land on it. The names must stay
             ' identical to those FromXml reads, or a round trip loses values.
-            Dim authenticatorSessionElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+            Dim authenticatorSessionElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
             SetAttribute(authenticatorSessionElement, "authenticatorSessionId", AuthenticatorSessionId)
             SetAttribute(authenticatorSessionElement, "userId", UserId)
             SetAttribute(authenticatorSessionElement, "sessionKey", SessionKey)
@@ -53,7 +53,7 @@ Namespace Model.Web
             SetAttribute(authenticatorSessionElement, "userAgent", UserAgent)
             Return authenticatorSessionElement
         End Function
-        Public Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As AuthenticatorSession
+        Public Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As AuthenticatorSession
             ' The tag must equal the class name exactly. Any other name throws ArgumentException
             ' before an attribute is read.
             If currentElement.Name <> GetType(AuthenticatorSession).Name Then Throw New ArgumentException($"The tag name of the current element in the XML is not correct. Expected: {GetType(AuthenticatorSession).Name}. Was {currentElement.Name}.")

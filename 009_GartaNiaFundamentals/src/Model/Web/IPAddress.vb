@@ -83,12 +83,12 @@ Namespace Model.Web
         ''' These attribute names must stay identical to the ones FromXml reads, or a round trip
         ''' loses values.
         ''' </summary>
-        Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
+        Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
 
 
             ' Create a new element and append it to the parent element
 
-            Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+            Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
             ' Set the properties as attributes
             SetAttribute(currentElement, "iPAddressId", IPAddressId)
@@ -99,7 +99,7 @@ Namespace Model.Web
             Return currentElement
         End Function
 
-        Public Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As IPAddress
+        Public Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As IPAddress
             ' Only an element named after this class is accepted; any other name throws
             ' ArgumentException.
             If currentElement.Name <> GetType(IPAddress).Name Then

@@ -1,13 +1,90 @@
+Imports System.Xml
+Imports GartaNia.Fundamentals.Enums
+
 Namespace Model.Web
     ''' <summary>
-    ''' SKELETON
+    ''' WebColorType record. Written from its callers and from the providers that load and save it
+    ''' (property names and types as those providers read and write them).
     ''' </summary>
     Public Class WebColorType
         Inherits GartaNiaObject
 
+        Protected Sub New()
+            MyBase.New()
+        End Sub
+
         Public Sub New(ByVal provider As Provider)
             MyBase.New(provider)
         End Sub
+
+        Public Property WebColorTypeId As Integer
+        Public Property Name As String
+        Public Property SystemType As Model.Web.WebColorTypeSystemType
+        Public Property WebColorTypeGuid As Guid
+        Public Property DefaultValue As String
+        Public Property Index As Integer
+        Public Property Created As Date
+        Public Property CreatedBy As Integer
+        Public Property LastEdited As Date
+        Public Property LastEditedBy As Integer
+        Public Property WebInUseItemId As Integer
+        Public Property Type As NodeType
+        Public Property InUse As Boolean
+        Public Property DisableDelete As Boolean
+
+        Public Shared Function Create(ByVal provider As Provider) As WebColorType
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return New WebColorType(provider)
+        End Function
+
+        Public Overrides Function ToXml(ByVal parentElement As XmlElement) As XmlElement
+            Dim element As XmlElement = MyBase.ToXml(parentElement)
+            SetAttribute(element, "webColorTypeId", WebColorTypeId)
+            SetAttribute(element, "name", Name)
+            SetAttribute(element, "systemType", CInt(SystemType))
+            SetAttribute(element, "webColorTypeGuid", WebColorTypeGuid)
+            SetAttribute(element, "defaultValue", DefaultValue)
+            SetAttribute(element, "index", Index)
+            SetAttribute(element, "created", Created)
+            SetAttribute(element, "createdBy", CreatedBy)
+            SetAttribute(element, "lastEdited", LastEdited)
+            SetAttribute(element, "lastEditedBy", LastEditedBy)
+            SetAttribute(element, "webInUseItemId", WebInUseItemId)
+            SetAttribute(element, "type", CInt(Type))
+            SetAttribute(element, "inUse", InUse)
+            SetAttribute(element, "disableDelete", DisableDelete)
+            Return element
+        End Function
+
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As XmlElement) As WebColorType
+            If currentElement Is Nothing Then Throw New ArgumentNullException("currentElement")
+            Dim result As New WebColorType(provider)
+            result.WebColorTypeId = GetInteger(currentElement, "webColorTypeId")
+            result.Name = GetString(currentElement, "name")
+            result.SystemType = CType(GetInteger(currentElement, "systemType"), Model.Web.WebColorTypeSystemType)
+            result.WebColorTypeGuid = GetGuid(currentElement, "webColorTypeGuid")
+            result.DefaultValue = GetString(currentElement, "defaultValue")
+            result.Index = GetInteger(currentElement, "index")
+            result.Created = GetDate(currentElement, "created")
+            result.CreatedBy = GetInteger(currentElement, "createdBy")
+            result.LastEdited = GetDate(currentElement, "lastEdited")
+            result.LastEditedBy = GetInteger(currentElement, "lastEditedBy")
+            result.WebInUseItemId = GetInteger(currentElement, "webInUseItemId")
+            result.Type = CType(GetInteger(currentElement, "type"), NodeType)
+            result.InUse = GetBoolean(currentElement, "inUse")
+            result.DisableDelete = GetBoolean(currentElement, "disableDelete")
+            Return result
+        End Function
+
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal parentElement As XmlElement, ByVal name As String) As WebColorType
+            Dim element As XmlElement = TryCast(parentElement.SelectSingleNode(name), XmlElement)
+            If element Is Nothing Then Return Nothing
+            Return FromXml(provider, TryCast(element.FirstChild, XmlElement))
+        End Function
+
+        Public Shared Function FromUserFriendlyXml(ByVal provider As Provider, ByVal currentElement As XmlElement, ByVal version As String) As WebColorType
+            Return FromXml(provider, currentElement)
+        End Function
 
     End Class
 End Namespace

@@ -1,13 +1,72 @@
+Imports System.Xml
+Imports GartaNia.Fundamentals.Enums
+
 Namespace Model.Web
     ''' <summary>
-    ''' SKELETON
+    ''' WebFolder record. Written from its callers and from the providers that load and save it
+    ''' (property names and types as those providers read and write them).
     ''' </summary>
     Public Class WebFolder
         Inherits GartaNiaObject
 
+        Protected Sub New()
+            MyBase.New()
+        End Sub
+
         Public Sub New(ByVal provider As Provider)
             MyBase.New(provider)
         End Sub
+
+        Public Property WebFolderId As Integer
+        Public Property Name As String
+        Public Property ParentId As Integer
+        Public Property Created As Date
+        Public Property CreatedBy As Integer
+        Public Property WebFolderGuid As Guid
+        Public Property LastEdited As Date
+        Public Property LastEditedBy As Integer
+
+        Public Shared Function Create(ByVal provider As Provider) As WebFolder
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return New WebFolder(provider)
+        End Function
+
+        Public Overrides Function ToXml(ByVal parentElement As XmlElement) As XmlElement
+            Dim element As XmlElement = MyBase.ToXml(parentElement)
+            SetAttribute(element, "webFolderId", WebFolderId)
+            SetAttribute(element, "name", Name)
+            SetAttribute(element, "parentId", ParentId)
+            SetAttribute(element, "created", Created)
+            SetAttribute(element, "createdBy", CreatedBy)
+            SetAttribute(element, "webFolderGuid", WebFolderGuid)
+            SetAttribute(element, "lastEdited", LastEdited)
+            SetAttribute(element, "lastEditedBy", LastEditedBy)
+            Return element
+        End Function
+
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As XmlElement) As WebFolder
+            If currentElement Is Nothing Then Throw New ArgumentNullException("currentElement")
+            Dim result As New WebFolder(provider)
+            result.WebFolderId = GetInteger(currentElement, "webFolderId")
+            result.Name = GetString(currentElement, "name")
+            result.ParentId = GetInteger(currentElement, "parentId")
+            result.Created = GetDate(currentElement, "created")
+            result.CreatedBy = GetInteger(currentElement, "createdBy")
+            result.WebFolderGuid = GetGuid(currentElement, "webFolderGuid")
+            result.LastEdited = GetDate(currentElement, "lastEdited")
+            result.LastEditedBy = GetInteger(currentElement, "lastEditedBy")
+            Return result
+        End Function
+
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal parentElement As XmlElement, ByVal name As String) As WebFolder
+            Dim element As XmlElement = TryCast(parentElement.SelectSingleNode(name), XmlElement)
+            If element Is Nothing Then Return Nothing
+            Return FromXml(provider, TryCast(element.FirstChild, XmlElement))
+        End Function
+
+        Public Shared Function FromUserFriendlyXml(ByVal provider As Provider, ByVal currentElement As XmlElement, ByVal version As String) As WebFolder
+            Return FromXml(provider, currentElement)
+        End Function
 
     End Class
 End Namespace

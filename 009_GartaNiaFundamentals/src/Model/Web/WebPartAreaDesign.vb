@@ -313,9 +313,9 @@ Namespace Model.Web
 
 #Region " XML Serialization methods "
 
-        Public Overrides Function ToXml(ByVal parentElement As Xml.XmlElement) As Xml.XmlElement
+        Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
 
-            Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+            Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
             SetAttribute(currentElement, "webPartAreaDesignId", WebPartAreaDesignId)
             SetAttribute(currentElement, "parentId", ParentId)
             SetAttribute(currentElement, "parentType", CInt(ParentType))
@@ -355,7 +355,7 @@ Namespace Model.Web
 
         End Function
 
-        Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As Xml.XmlElement) As WebPartAreaDesign
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As System.Xml.XmlElement) As WebPartAreaDesign
 
             ' The element name must equal the class name. ExportToXml creates the element with
             ' that same literal, so renaming the class breaks both export and import.
@@ -407,7 +407,7 @@ Namespace Model.Web
         ''' The colour attributes go through GetColorWithDefault instead of being read as plain
         ''' strings.
         ''' </summary>
-        Public Shared Function FromXmlWithDefault(ByVal provider As Provider, ByVal currentElement As Xml.XmlElement, ByRef webSerializableObject As WebSerializableObject) As WebPartAreaDesign
+        Public Shared Function FromXmlWithDefault(ByVal provider As Provider, ByVal currentElement As System.Xml.XmlElement, ByRef webSerializableObject As WebSerializableObject) As WebPartAreaDesign
 
             If currentElement.Name <> GetType(WebPartAreaDesign).Name Then
                 Throw New ArgumentException(String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", GetType(WebPartAreaDesign).Name, currentElement.Name))
@@ -522,8 +522,8 @@ Namespace Model.Web
         ''' </summary>
         Public Function ExportToXml(ByVal provider As Provider, ByVal currentXmlDocument As Xml.XmlDocument) As String
 
-            Dim newElement As Xml.XmlElement = currentXmlDocument.CreateElement("WebPartAreaDesign")
-            Dim webPartAreaDesignElement As Xml.XmlElement = Me.ToXml(newElement)
+            Dim newElement As System.Xml.XmlElement = currentXmlDocument.CreateElement("WebPartAreaDesign")
+            Dim webPartAreaDesignElement As System.Xml.XmlElement = Me.ToXml(newElement)
 
             If webPartAreaDesignElement.HasAttribute("webPartAreaDesignId") Then
                 webPartAreaDesignElement.Attributes("webPartAreaDesignId").Value = "0"
@@ -550,7 +550,7 @@ Namespace Model.Web
             For Each item As WebPartAreaSideDesign In WebPartAreaSideDesigns
                 Dim frag As Xml.XmlDocumentFragment = currentXmlDocument.CreateDocumentFragment()
                 frag.InnerXml = item.ExportToXml(provider, currentXmlDocument)
-                Dim exportedElement As Xml.XmlElement = CType(frag.FirstChild, Xml.XmlElement)
+                Dim exportedElement As System.Xml.XmlElement = CType(frag.FirstChild, System.Xml.XmlElement)
                 webPartAreaDesignElement.AppendChild(exportedElement)
             Next
 
@@ -623,7 +623,7 @@ Namespace Model.Web
 
             Dim importDoc As New Xml.XmlDocument()
             importDoc.LoadXml(webPartAreaDesignXmlString)
-            Dim currentElement As Xml.XmlElement = importDoc.DocumentElement()
+            Dim currentElement As System.Xml.XmlElement = importDoc.DocumentElement()
             Dim result As WebPartAreaDesign = WebPartAreaDesign.FromXmlWithDefault(provider, currentElement, webSerializableObject)
             result.ParentType = parentType
             If Not saveOperation Then
@@ -708,7 +708,7 @@ Namespace Model.Web
 
                 Dim importDoc As New Xml.XmlDocument()
                 importDoc.LoadXml(webPartAreaSideDesignXmlString)
-                Dim currentElement As Xml.XmlElement = importDoc.DocumentElement()
+                Dim currentElement As System.Xml.XmlElement = importDoc.DocumentElement()
 
                 importedSideType = CType(SerializableObject.GetInteger(currentElement, "sideType"), SideType)
 

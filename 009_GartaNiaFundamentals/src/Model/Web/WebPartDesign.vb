@@ -311,7 +311,7 @@ Namespace Model.Web
     Public Overrides Sub Reload()
     End Sub
 
-    Public Overrides Function ToXml(ByVal parentElement As Xml.XmlElement) As Xml.XmlElement
+    Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
       Dim currentElement = MyBase.ToXml(parentElement)
 
       SetAttribute(currentElement, "webPartDesignId", WebPartDesignId)
@@ -329,7 +329,7 @@ Namespace Model.Web
       Return currentElement
     End Function
 
-    Public Shared Shadows Function FromXml(ByVal provider As Provider, ByVal currentElement As Xml.XmlElement) As WebPartDesign
+    Public Shared Shadows Function FromXml(ByVal provider As Provider, ByVal currentElement As System.Xml.XmlElement) As WebPartDesign
       ' The element name must match the class name exactly, or an ArgumentException is thrown.
       If currentElement.Name <> GetType(WebPartDesign).Name Then
         Throw New ArgumentException(String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", GetType(WebPartDesign).Name, currentElement.Name))
@@ -356,7 +356,7 @@ Namespace Model.Web
     ''' getters. ImportFromXml passes its own serializer here and later reads its
     ''' SerializationProblemExist flag.
     ''' </summary>
-    Public Shared Shadows Function FromXmlWithDefault(ByVal provider As Provider, ByVal currentElement As Xml.XmlElement, ByRef WebSerializableObject As WebSerializableObject) As WebPartDesign
+    Public Shared Shadows Function FromXmlWithDefault(ByVal provider As Provider, ByVal currentElement As System.Xml.XmlElement, ByRef WebSerializableObject As WebSerializableObject) As WebPartDesign
       If currentElement.Name <> GetType(WebPartDesign).Name Then
         Throw New ArgumentException(String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", GetType(WebPartDesign).Name, currentElement.Name))
       End If
@@ -411,7 +411,7 @@ Namespace Model.Web
 
       Dim doc As New Xml.XmlDocument
 
-      Dim XmlRootElement As Xml.XmlElement = doc.CreateElement("GartaNiaWebPartDesign")
+      Dim XmlRootElement As System.Xml.XmlElement = doc.CreateElement("GartaNiaWebPartDesign")
       doc.AppendChild(XmlRootElement)
 
       'Attaching all the needed xml-attributes to current root, saying something about version and what gartania version exported the document
@@ -438,7 +438,7 @@ Namespace Model.Web
 
       doc.AppendChild(XmlRootElement)
 
-      Dim jobElement As Xml.XmlElement = ToXml(XmlRootElement)
+      Dim jobElement As System.Xml.XmlElement = ToXml(XmlRootElement)
 
       ' Database ids, theme, style sheet and audit fields are blanked in the file. ImportFromXml
       ' resets them again regardless of what the file holds.
@@ -466,7 +466,7 @@ Namespace Model.Web
         ' files those images use.
         xmlFrag.InnerXml = areaDesign.ExportToXml(provider, doc)
 
-        Dim backgroundImagesElement As Xml.XmlElement = xmlFrag.FirstChild
+        Dim backgroundImagesElement As System.Xml.XmlElement = xmlFrag.FirstChild
         WebSiteThemeBackgroundImage.AppenBackgroundImagesToXmlElement(provider, backgroundImagesElement, doc, webFiles, areaDesign.BackgroundImages)
         jobElement.AppendChild(backgroundImagesElement)
       Next
@@ -478,7 +478,7 @@ Namespace Model.Web
       For Each exportFile As WebFile In webFiles
         Dim xmlFrag As Xml.XmlDocumentFragment = doc.CreateDocumentFragment()
         xmlFrag.InnerXml = exportFile.ExportToXml(provider, doc)
-        Dim webFileElement As Xml.XmlElement = xmlFrag.FirstChild
+        Dim webFileElement As System.Xml.XmlElement = xmlFrag.FirstChild
         ' The folder is loaded by id here only to write its Guid.
         Dim parentWebFolder As WebFolder = WebFolder.LoadById(provider, exportFile.ParentId)
         Dim attrXmlParentGuid As Xml.XmlAttribute = doc.CreateAttribute("parentGuid")
@@ -490,7 +490,7 @@ Namespace Model.Web
       For Each colorType As WebColorType In webColorTypes
         Dim xmlFrag As Xml.XmlDocumentFragment = doc.CreateDocumentFragment()
         xmlFrag.InnerXml = colorType.ExportToXml(provider, doc)
-        Dim webColorTypeElement As Xml.XmlElement = xmlFrag.FirstChild
+        Dim webColorTypeElement As System.Xml.XmlElement = xmlFrag.FirstChild
         XmlRootElement.AppendChild(webColorTypeElement)
       Next
 
@@ -516,7 +516,7 @@ Namespace Model.Web
           Return Nothing
         End Try
 
-        Dim XmlRootElement As Xml.XmlElement = doc.DocumentElement
+        Dim XmlRootElement As System.Xml.XmlElement = doc.DocumentElement
 
         ' The root must be GartaNiaWebPartDesign and its first child must be the WebPartDesign
         ' element. ExportToXml writes the design before the files and colour types for this
@@ -576,7 +576,7 @@ Namespace Model.Web
             Case "WebPartDesign"
               Dim xmlDoc As New Xml.XmlDocument
               xmlDoc.LoadXml(node.OuterXml)
-              Dim element As Xml.XmlElement = xmlDoc.DocumentElement
+              Dim element As System.Xml.XmlElement = xmlDoc.DocumentElement
 
               webPartDesignForImport = FromXmlWithDefault(provider, element, importSerializer)
               ' The caller's name replaces the exported one. Ids, theme, style sheet and audit
@@ -672,7 +672,7 @@ Namespace Model.Web
         Dim areaTypeIncomming As WebPartAreaDesign.AreaType
         Dim doc As New Xml.XmlDocument
         doc.LoadXml(webPartAreaDesignXmlString)
-        Dim element As Xml.XmlElement = doc.DocumentElement
+        Dim element As System.Xml.XmlElement = doc.DocumentElement
 
         'Get type and check that it is an exiting type and an valid type for an webPartAreaDesign
         areaTypeIncomming = CType(SerializableObject.GetInteger(element, "webPartAreaType"), WebPartAreaDesign.AreaType)

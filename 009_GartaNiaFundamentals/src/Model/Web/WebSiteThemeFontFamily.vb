@@ -1,13 +1,75 @@
+Imports System.Xml
+Imports GartaNia.Fundamentals.Enums
+
 Namespace Model.Web
     ''' <summary>
-    ''' SKELETON
+    ''' WebSiteThemeFontFamily record. Written from its callers and from the providers that load and save it
+    ''' (property names and types as those providers read and write them).
     ''' </summary>
     Public Class WebSiteThemeFontFamily
         Inherits GartaNiaObject
 
+        Protected Sub New()
+            MyBase.New()
+        End Sub
+
         Public Sub New(ByVal provider As Provider)
             MyBase.New(provider)
         End Sub
+
+        Public Property WebSiteThemeFontFamilyId As Integer
+        Public Property FontFamily As String
+        Public Property Name As String
+        Public Property WebSiteThemeFontFamilyGuid As Guid
+        Public Property Created As Date
+        Public Property CreatedBy As Integer
+        Public Property LastEdited As Date
+        Public Property LastEditedBy As Integer
+        Public Property InUse As Boolean
+
+        Public Shared Function Create(ByVal provider As Provider) As WebSiteThemeFontFamily
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return New WebSiteThemeFontFamily(provider)
+        End Function
+
+        Public Overrides Function ToXml(ByVal parentElement As XmlElement) As XmlElement
+            Dim element As XmlElement = MyBase.ToXml(parentElement)
+            SetAttribute(element, "webSiteThemeFontFamilyId", WebSiteThemeFontFamilyId)
+            SetAttribute(element, "fontFamily", FontFamily)
+            SetAttribute(element, "name", Name)
+            SetAttribute(element, "webSiteThemeFontFamilyGuid", WebSiteThemeFontFamilyGuid)
+            SetAttribute(element, "created", Created)
+            SetAttribute(element, "createdBy", CreatedBy)
+            SetAttribute(element, "lastEdited", LastEdited)
+            SetAttribute(element, "lastEditedBy", LastEditedBy)
+            SetAttribute(element, "inUse", InUse)
+            Return element
+        End Function
+
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As XmlElement) As WebSiteThemeFontFamily
+            If currentElement Is Nothing Then Throw New ArgumentNullException("currentElement")
+            Dim result As New WebSiteThemeFontFamily(provider)
+            result.WebSiteThemeFontFamilyId = GetInteger(currentElement, "webSiteThemeFontFamilyId")
+            result.FontFamily = GetString(currentElement, "fontFamily")
+            result.Name = GetString(currentElement, "name")
+            result.WebSiteThemeFontFamilyGuid = GetGuid(currentElement, "webSiteThemeFontFamilyGuid")
+            result.Created = GetDate(currentElement, "created")
+            result.CreatedBy = GetInteger(currentElement, "createdBy")
+            result.LastEdited = GetDate(currentElement, "lastEdited")
+            result.LastEditedBy = GetInteger(currentElement, "lastEditedBy")
+            result.InUse = GetBoolean(currentElement, "inUse")
+            Return result
+        End Function
+
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal parentElement As XmlElement, ByVal name As String) As WebSiteThemeFontFamily
+            Dim element As XmlElement = TryCast(parentElement.SelectSingleNode(name), XmlElement)
+            If element Is Nothing Then Return Nothing
+            Return FromXml(provider, TryCast(element.FirstChild, XmlElement))
+        End Function
+
+        Public Shared Function FromUserFriendlyXml(ByVal provider As Provider, ByVal currentElement As XmlElement, ByVal version As String) As WebSiteThemeFontFamily
+            Return FromXml(provider, currentElement)
+        End Function
 
     End Class
 End Namespace

@@ -1,13 +1,75 @@
+Imports System.Xml
+Imports GartaNia.Fundamentals.Enums
+
 Namespace Model.Web
     ''' <summary>
-    ''' SKELETON
+    ''' WebStyleSheet record. Written from its callers and from the providers that load and save it
+    ''' (property names and types as those providers read and write them).
     ''' </summary>
     Public Class WebStyleSheet
         Inherits GartaNiaObject
 
+        Protected Sub New()
+            MyBase.New()
+        End Sub
+
         Public Sub New(ByVal provider As Provider)
             MyBase.New(provider)
         End Sub
+
+        Public Property WebStyleSheetId As Integer
+        Public Property Name As String
+        Public Property ParentId As Integer
+        Public Property LayoutId As Integer
+        Public Property Created As Date
+        Public Property CreatedBy As Integer
+        Public Property LastEdited As Date
+        Public Property LastEditedBy As Integer
+        Public Property InUse As Boolean
+
+        Public Shared Function Create(ByVal provider As Provider) As WebStyleSheet
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return New WebStyleSheet(provider)
+        End Function
+
+        Public Overrides Function ToXml(ByVal parentElement As XmlElement) As XmlElement
+            Dim element As XmlElement = MyBase.ToXml(parentElement)
+            SetAttribute(element, "webStyleSheetId", WebStyleSheetId)
+            SetAttribute(element, "name", Name)
+            SetAttribute(element, "parentId", ParentId)
+            SetAttribute(element, "layoutId", LayoutId)
+            SetAttribute(element, "created", Created)
+            SetAttribute(element, "createdBy", CreatedBy)
+            SetAttribute(element, "lastEdited", LastEdited)
+            SetAttribute(element, "lastEditedBy", LastEditedBy)
+            SetAttribute(element, "inUse", InUse)
+            Return element
+        End Function
+
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As XmlElement) As WebStyleSheet
+            If currentElement Is Nothing Then Throw New ArgumentNullException("currentElement")
+            Dim result As New WebStyleSheet(provider)
+            result.WebStyleSheetId = GetInteger(currentElement, "webStyleSheetId")
+            result.Name = GetString(currentElement, "name")
+            result.ParentId = GetInteger(currentElement, "parentId")
+            result.LayoutId = GetInteger(currentElement, "layoutId")
+            result.Created = GetDate(currentElement, "created")
+            result.CreatedBy = GetInteger(currentElement, "createdBy")
+            result.LastEdited = GetDate(currentElement, "lastEdited")
+            result.LastEditedBy = GetInteger(currentElement, "lastEditedBy")
+            result.InUse = GetBoolean(currentElement, "inUse")
+            Return result
+        End Function
+
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal parentElement As XmlElement, ByVal name As String) As WebStyleSheet
+            Dim element As XmlElement = TryCast(parentElement.SelectSingleNode(name), XmlElement)
+            If element Is Nothing Then Return Nothing
+            Return FromXml(provider, TryCast(element.FirstChild, XmlElement))
+        End Function
+
+        Public Shared Function FromUserFriendlyXml(ByVal provider As Provider, ByVal currentElement As XmlElement, ByVal version As String) As WebStyleSheet
+            Return FromXml(provider, currentElement)
+        End Function
 
     End Class
 End Namespace

@@ -1,13 +1,75 @@
+Imports System.Xml
+Imports GartaNia.Fundamentals.Enums
+
 Namespace Model.WebHook
     ''' <summary>
-    ''' SKELETON
+    ''' WebHook record. Written from its callers and from the providers that load and save it
+    ''' (property names and types as those providers read and write them).
     ''' </summary>
     Public Class WebHook
         Inherits GartaNiaObject
 
+        Protected Sub New()
+            MyBase.New()
+        End Sub
+
         Public Sub New(ByVal provider As Provider)
             MyBase.New(provider)
         End Sub
+
+        Public Property WebHookId As Integer
+        Public Property Name As String
+        Public Property Enabled As Boolean
+        Public Property TableId As Enums.TableId
+        Public Property EventTypeId As WebHookEventType
+        Public Property Type As String
+        Public Property TypeDisplayName As String
+        Public Property Url As String
+        Public Property Description As String
+
+        Public Shared Function Create(ByVal provider As Provider) As WebHook
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return New WebHook(provider)
+        End Function
+
+        Public Overrides Function ToXml(ByVal parentElement As XmlElement) As XmlElement
+            Dim element As XmlElement = MyBase.ToXml(parentElement)
+            SetAttribute(element, "webHookId", WebHookId)
+            SetAttribute(element, "name", Name)
+            SetAttribute(element, "enabled", Enabled)
+            SetAttribute(element, "tableId", CInt(TableId))
+            SetAttribute(element, "eventTypeId", CInt(EventTypeId))
+            SetAttribute(element, "type", Type)
+            SetAttribute(element, "typeDisplayName", TypeDisplayName)
+            SetAttribute(element, "url", Url)
+            SetAttribute(element, "description", Description)
+            Return element
+        End Function
+
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As XmlElement) As WebHook
+            If currentElement Is Nothing Then Throw New ArgumentNullException("currentElement")
+            Dim result As New WebHook(provider)
+            result.WebHookId = GetInteger(currentElement, "webHookId")
+            result.Name = GetString(currentElement, "name")
+            result.Enabled = GetBoolean(currentElement, "enabled")
+            result.TableId = CType(GetInteger(currentElement, "tableId"), Enums.TableId)
+            result.EventTypeId = CType(GetInteger(currentElement, "eventTypeId"), WebHookEventType)
+            result.Type = GetString(currentElement, "type")
+            result.TypeDisplayName = GetString(currentElement, "typeDisplayName")
+            result.Url = GetString(currentElement, "url")
+            result.Description = GetString(currentElement, "description")
+            Return result
+        End Function
+
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal parentElement As XmlElement, ByVal name As String) As WebHook
+            Dim element As XmlElement = TryCast(parentElement.SelectSingleNode(name), XmlElement)
+            If element Is Nothing Then Return Nothing
+            Return FromXml(provider, TryCast(element.FirstChild, XmlElement))
+        End Function
+
+        Public Shared Function FromUserFriendlyXml(ByVal provider As Provider, ByVal currentElement As XmlElement, ByVal version As String) As WebHook
+            Return FromXml(provider, currentElement)
+        End Function
 
     End Class
 End Namespace

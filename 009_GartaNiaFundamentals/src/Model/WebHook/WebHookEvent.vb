@@ -1,13 +1,99 @@
+Imports System.Xml
+Imports GartaNia.Fundamentals.Enums
+
 Namespace Model.WebHook
     ''' <summary>
-    ''' SKELETON
+    ''' WebHookEvent record. Written from its callers and from the providers that load and save it
+    ''' (property names and types as those providers read and write them).
     ''' </summary>
     Public Class WebHookEvent
         Inherits GartaNiaObject
 
+        Protected Sub New()
+            MyBase.New()
+        End Sub
+
         Public Sub New(ByVal provider As Provider)
             MyBase.New(provider)
         End Sub
+
+        Public Property Id As Integer
+        Public Property WebHookId As Integer
+        Public Property JsonBody As String
+        Public Property AddDate As Date
+        Public Property StartDate As Date?
+        Public Property EndDate As Date?
+        Public Property Duration As String
+        Public Property Status As WebHookEventStatus
+        Public Property Retries As Integer
+        Public Property NextRetry As Date
+        Public Property HttpResponseCode As Integer
+        Public Property HttpResponseBody As String
+        Public Property ObjectId As Integer
+        Public Property TableId As TableId
+        Public Property ObjectNumber As String
+        Public Property WebHookUrl As String
+        Public Property StartedBy As Integer
+
+        Public Shared Function Create(ByVal provider As Provider) As WebHookEvent
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return New WebHookEvent(provider)
+        End Function
+
+        Public Overrides Function ToXml(ByVal parentElement As XmlElement) As XmlElement
+            Dim element As XmlElement = MyBase.ToXml(parentElement)
+            SetAttribute(element, "id", Id)
+            SetAttribute(element, "webHookId", WebHookId)
+            SetAttribute(element, "jsonBody", JsonBody)
+            SetAttribute(element, "addDate", AddDate)
+            If StartDate.HasValue Then SetAttribute(element, "startDate", StartDate.Value)
+            If EndDate.HasValue Then SetAttribute(element, "endDate", EndDate.Value)
+            SetAttribute(element, "duration", Duration)
+            SetAttribute(element, "status", CInt(Status))
+            SetAttribute(element, "retries", Retries)
+            SetAttribute(element, "nextRetry", NextRetry)
+            SetAttribute(element, "httpResponseCode", HttpResponseCode)
+            SetAttribute(element, "httpResponseBody", HttpResponseBody)
+            SetAttribute(element, "objectId", ObjectId)
+            SetAttribute(element, "tableId", CInt(TableId))
+            SetAttribute(element, "objectNumber", ObjectNumber)
+            SetAttribute(element, "webHookUrl", WebHookUrl)
+            SetAttribute(element, "startedBy", StartedBy)
+            Return element
+        End Function
+
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As XmlElement) As WebHookEvent
+            If currentElement Is Nothing Then Throw New ArgumentNullException("currentElement")
+            Dim result As New WebHookEvent(provider)
+            result.Id = GetInteger(currentElement, "id")
+            result.WebHookId = GetInteger(currentElement, "webHookId")
+            result.JsonBody = GetString(currentElement, "jsonBody")
+            result.AddDate = GetDate(currentElement, "addDate")
+            If currentElement.HasAttribute("startDate") Then result.StartDate = GetDate(currentElement, "startDate")
+            If currentElement.HasAttribute("endDate") Then result.EndDate = GetDate(currentElement, "endDate")
+            result.Duration = GetString(currentElement, "duration")
+            result.Status = CType(GetInteger(currentElement, "status"), WebHookEventStatus)
+            result.Retries = GetInteger(currentElement, "retries")
+            result.NextRetry = GetDate(currentElement, "nextRetry")
+            result.HttpResponseCode = GetInteger(currentElement, "httpResponseCode")
+            result.HttpResponseBody = GetString(currentElement, "httpResponseBody")
+            result.ObjectId = GetInteger(currentElement, "objectId")
+            result.TableId = CType(GetInteger(currentElement, "tableId"), TableId)
+            result.ObjectNumber = GetString(currentElement, "objectNumber")
+            result.WebHookUrl = GetString(currentElement, "webHookUrl")
+            result.StartedBy = GetInteger(currentElement, "startedBy")
+            Return result
+        End Function
+
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal parentElement As XmlElement, ByVal name As String) As WebHookEvent
+            Dim element As XmlElement = TryCast(parentElement.SelectSingleNode(name), XmlElement)
+            If element Is Nothing Then Return Nothing
+            Return FromXml(provider, TryCast(element.FirstChild, XmlElement))
+        End Function
+
+        Public Shared Function FromUserFriendlyXml(ByVal provider As Provider, ByVal currentElement As XmlElement, ByVal version As String) As WebHookEvent
+            Return FromXml(provider, currentElement)
+        End Function
 
     End Class
 End Namespace

@@ -28,8 +28,8 @@ Namespace Model.Workflow
 
 #Region " XML Methods "
 
-    Public Overrides Function ToXml(ByVal parentElement As Xml.XmlElement) As Xml.XmlElement
-      Dim xmlElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+    Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+      Dim xmlElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
       SetAttribute(xmlElement, "workflowId", WorkflowId)
       SetAttribute(xmlElement, "name", Name)
@@ -67,7 +67,7 @@ Namespace Model.Workflow
       Return xmlElement
     End Function
 
-    Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As Xml.XmlElement) As Workflow
+    Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As System.Xml.XmlElement) As Workflow
       ' The element name must equal the class name "Workflow"; renaming the class changes the tag
       ' this accepts.
       If currentElement.Name <> GetType(Workflow).Name Then Throw New ArgumentException(String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", GetType(Workflow).Name, currentElement.Name))

@@ -71,8 +71,8 @@ Namespace Model.Workflow
     ''' <summary>
     ''' These attribute names must match the ones FromXml reads, or a round trip drops the value.
     ''' </summary>
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-      Dim objectElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+      Dim objectElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
       SetAttribute(objectElement, "workflowAccessId", WorkflowAccessId)
       SetAttribute(objectElement, "ticket", Ticket)
       SetAttribute(objectElement, "startTime", StartTime)
@@ -83,7 +83,7 @@ Namespace Model.Workflow
     ''' <summary>
     ''' The element name must equal the class name "WorkflowAccess", or ArgumentException is thrown.
     ''' </summary>
-    Public Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As WorkflowAccess
+    Public Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As WorkflowAccess
       If currentElement.Name <> GetType(WorkflowAccess).Name Then
         Throw New ArgumentException( _
          String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", GetType(WorkflowAccess).Name, currentElement.Name))
@@ -106,12 +106,12 @@ Namespace Model.Workflow
       If xmlString Is Nothing Then Return Nothing
       Dim doc As New Xml.XmlDocument
       doc.LoadXml(xmlString)
-      Dim objectElement As Xml.XmlElement = TryCast(doc.SelectSingleNode("object"), Xml.XmlElement)
-      Dim currentElement As Xml.XmlElement
+      Dim objectElement As System.Xml.XmlElement = TryCast(doc.SelectSingleNode("object"), System.Xml.XmlElement)
+      Dim currentElement As System.Xml.XmlElement
       If objectElement IsNot Nothing AndAlso objectElement.HasChildNodes AndAlso objectElement.ChildNodes.Count > 0 Then
-        currentElement = TryCast(objectElement.ChildNodes(0), Xml.XmlElement)
+        currentElement = TryCast(objectElement.ChildNodes(0), System.Xml.XmlElement)
       Else
-        currentElement = TryCast(doc.SelectSingleNode("/*"), Xml.XmlElement)
+        currentElement = TryCast(doc.SelectSingleNode("/*"), System.Xml.XmlElement)
       End If
       If currentElement Is Nothing Then Return Nothing
       Return FromXml(provider, currentElement)

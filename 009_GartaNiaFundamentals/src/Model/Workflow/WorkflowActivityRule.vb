@@ -71,7 +71,7 @@ Namespace Model.Workflow
     ''' These attribute names must match those read in FromXml, or a round trip drops the value.
     ''' </summary>
     Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
-      Dim objectElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+      Dim objectElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
       SetAttribute(objectElement, "workflowActivityRuleId", WorkflowActivityRuleId)
       SetAttribute(objectElement, "workflowVersionId", WorkflowVersionId)
       SetAttribute(objectElement, "activityName", ActivityName)
@@ -82,7 +82,7 @@ Namespace Model.Workflow
     ''' <summary>
     ''' The element name must equal "WorkflowActivityRule", or ArgumentException is thrown.
     ''' </summary>
-    Public Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As WorkflowActivityRule
+    Public Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As WorkflowActivityRule
       If currentElement.Name <> GetType(WorkflowActivityRule).Name Then
         Throw New ArgumentException( _
          String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", GetType(WorkflowActivityRule).Name, currentElement.Name))

@@ -78,7 +78,7 @@ Namespace Model.Workflow
     ''' These attribute names must match those read in FromXml, or a round trip drops the value.
     ''' </summary>
     Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
-      Dim objectElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+      Dim objectElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
       SetAttribute(objectElement, "workflowExternalSiteRelationId", WorkflowExternalSiteRelationId)
       SetAttribute(objectElement, "externalPublishSiteId", ExternalPublishSiteId)
       SetAttribute(objectElement, "workflowId", WorkflowId)
@@ -89,7 +89,7 @@ Namespace Model.Workflow
     ''' <summary>
     ''' The element name must equal "WorkflowExternalSiteRelation", or ArgumentException is thrown.
     ''' </summary>
-    Public Shared Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As WorkflowExternalSiteRelation
+    Public Shared Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As WorkflowExternalSiteRelation
       If currentElement.Name <> GetType(WorkflowExternalSiteRelation).Name Then
         Throw New ArgumentException( _
          String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", GetType(WorkflowExternalSiteRelation).Name, currentElement.Name))
@@ -114,12 +114,12 @@ Namespace Model.Workflow
       If xmlString Is Nothing Then Return Nothing
       Dim doc As New Xml.XmlDocument
       doc.LoadXml(xmlString)
-      Dim objectElement As Xml.XmlElement = TryCast(doc.SelectSingleNode("object"), Xml.XmlElement)
-      Dim currentElement As Xml.XmlElement
+      Dim objectElement As System.Xml.XmlElement = TryCast(doc.SelectSingleNode("object"), System.Xml.XmlElement)
+      Dim currentElement As System.Xml.XmlElement
       If objectElement IsNot Nothing AndAlso objectElement.HasChildNodes AndAlso objectElement.ChildNodes.Count > 0 Then
-        currentElement = TryCast(objectElement.ChildNodes(0), Xml.XmlElement)
+        currentElement = TryCast(objectElement.ChildNodes(0), System.Xml.XmlElement)
       Else
-        currentElement = TryCast(doc.SelectSingleNode("/*"), Xml.XmlElement)
+        currentElement = TryCast(doc.SelectSingleNode("/*"), System.Xml.XmlElement)
       End If
       If currentElement Is Nothing Then Return Nothing
       Return FromXml(provider, currentElement)

@@ -259,8 +259,8 @@ Namespace Model.Workflow
     ''' <returns>
     ''' The XmlElement created for this <see cref="GartaNiaObject"/>.
     ''' </returns>
-    Public Overrides Function ToXml(ByVal parentElement As Xml.XmlElement) As Xml.XmlElement
-      Dim elementName As Xml.XmlElement
+    Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+      Dim elementName As System.Xml.XmlElement
 
       elementName = MyBase.ToXml(parentElement)
       ' Attribute casing differs from WorkflowInstance's XML: "Initiated" and "InitiatedBy" here,
@@ -294,7 +294,7 @@ Namespace Model.Workflow
     ''' <param name="provider">The provider object that has the connection to database</param>
     ''' <param name="currentElement">The XML element.</param>
     ''' <returns>The instansiated <see cref="WorkflowInstanceNode"/>.</returns>
-    Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As Xml.XmlElement) As WorkflowInstanceNode
+    Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As System.Xml.XmlElement) As WorkflowInstanceNode
       ' The element name must equal the class name. currentElement must not be Nothing, and
       ' provider is not checked here as it is in Create.
       If currentElement.Name <> GetType(WorkflowInstanceNode).Name Then

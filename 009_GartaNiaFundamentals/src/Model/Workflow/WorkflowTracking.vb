@@ -66,8 +66,8 @@ Namespace Model.Workflow
     ''' <returns>
     ''' The XmlElement created for this <see cref="GartaNiaObject"/>.
     ''' </returns>
-    Public Overrides Function ToXml(ByVal parentElement As Xml.XmlElement) As Xml.XmlElement
-      Dim elementName As Xml.XmlElement
+    Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+      Dim elementName As System.Xml.XmlElement
 
       elementName = MyBase.ToXml(parentElement)
 
@@ -91,7 +91,7 @@ Namespace Model.Workflow
     ''' <param name="provider">The provider object that has the connection to database</param>
     ''' <param name="currentElement">The XML element.</param>
     ''' <returns>The instansiated <see cref="WorkflowTracking"/>.</returns>
-    Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As Xml.XmlElement) As WorkflowTracking
+    Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As System.Xml.XmlElement) As WorkflowTracking
       If currentElement.Name <> GetType(WorkflowTracking).Name Then
         Throw New ArgumentException(String.Format("The tag name of the current element " &
                                                    "in the XML is not correct. Expected: {0}. " &

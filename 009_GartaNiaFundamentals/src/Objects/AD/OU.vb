@@ -17,13 +17,13 @@ Public Class OU
 
     End Sub
 
-    Public Sub New(currentElement As Xml.XmlElement)
+    Public Sub New(currentElement As System.Xml.XmlElement)
         Me.New()
         FromXml(currentElement)
 
     End Sub
 
-    Public Overrides Sub FromXml(currentElement As Xml.XmlElement)
+    Public Overrides Sub FromXml(currentElement As System.Xml.XmlElement)
         MyBase.FromXml(currentElement)
 
         ' Attribute names here must match those written in ToXml exactly, since XML names are
@@ -34,8 +34,8 @@ Public Class OU
 
     End Sub
 
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-        Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+        Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
         ' Writes the same three attributes FromXml reads; add any new field to both.
         SetAttributeValue(currentElement, "id", _Id)

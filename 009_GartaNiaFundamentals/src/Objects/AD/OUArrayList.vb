@@ -16,7 +16,7 @@ Public Class OUArrayList
     ''' <summary>
     ''' Initializes a new instance of OUArrayList with XML-Element.
     ''' </summary>
-    Public Sub New(currentElement As Xml.XmlElement)
+    Public Sub New(currentElement As System.Xml.XmlElement)
         ' Starts empty, then loads the entries from the element through the base list's FromXml.
         Me.New()
 

@@ -24,15 +24,15 @@ Public Class Field
 
     End Sub
 
-    Public Sub New(ByVal xml As Xml.XmlElement)
+    Public Sub New(ByVal xml As System.Xml.XmlElement)
         Me.New()
 
         FromXml(xml)
 
     End Sub
 
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-        Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+        Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
         SetAttributeValue(currentElement, "id", _Id)
         SetAttributeValue(currentElement, "basetype", CInt(_BaseType))
@@ -47,7 +47,7 @@ Public Class Field
 
     End Function
 
-    Public Overrides Sub FromXml(currentElement As Xml.XmlElement)
+    Public Overrides Sub FromXml(currentElement As System.Xml.XmlElement)
         MyBase.FromXml(currentElement)
 
         _Id = GetAttributeValueInteger(currentElement, "id")
@@ -60,7 +60,7 @@ Public Class Field
 
         ' The child is found by the runtime type name of Values, so renaming that class changes
         ' which element is read.
-        Dim valuesNode As Xml.XmlElement = TryCast(currentElement.SelectSingleNode(Values.GetType().Name), Xml.XmlElement)
+        Dim valuesNode As System.Xml.XmlElement = TryCast(currentElement.SelectSingleNode(Values.GetType().Name), System.Xml.XmlElement)
 
         ' Without that child the current values stay; with it they are cleared first so earlier
         ' entries are dropped.

@@ -13,7 +13,7 @@ Public Class FieldHashTable
         MyBase.New()
     End Sub
 
-    Public Sub New(currentElement As Xml.XmlElement)
+    Public Sub New(currentElement As System.Xml.XmlElement)
         Me.New()
 
         '---- de-serialization from XML
@@ -21,14 +21,14 @@ Public Class FieldHashTable
 
     End Sub
 
-    Public Overrides Sub FromXml(currentElement As Xml.XmlElement)
+    Public Overrides Sub FromXml(currentElement As System.Xml.XmlElement)
         MyBase.FromXml(currentElement)
 
         '---- Wenn Knoten keine Kinder enthält, kann auch nichs gelesen werden
         If currentElement.HasChildNodes Then
             ' Every child node must be an element; a comment or text node fails the cast and
             ' throws.
-            For Each childElement As Xml.XmlElement In currentElement.ChildNodes
+            For Each childElement As System.Xml.XmlElement In currentElement.ChildNodes
                 Dim item As New Field(childElement)
                 Add(item.Name, item)
             Next
@@ -36,8 +36,8 @@ Public Class FieldHashTable
 
     End Sub
 
-    Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-        Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+    Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+        Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
         For Each item In Values
             item.ToXml(currentElement)

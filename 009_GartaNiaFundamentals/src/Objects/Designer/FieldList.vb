@@ -16,7 +16,7 @@ Public Class FieldList
     ''' <summary>
     ''' Starts from an empty list, then fills it from the element through the base FromXml.
     ''' </summary>
-    Public Sub New(ByVal currentElement As Xml.XmlElement)
+    Public Sub New(ByVal currentElement As System.Xml.XmlElement)
         Me.New()
 
         '---- de-serialization from XML

@@ -104,21 +104,21 @@ Namespace Objects.Synchronization
         Public Function ToXmlDocument() As Xml.XmlDocument
             Dim xmlDocument As New Xml.XmlDocument
             xmlDocument.AppendChild(xmlDocument.CreateXmlDeclaration("1.0", "utf-8", ""))
-            Dim rootElement As Xml.XmlElement = xmlDocument.CreateElement("root")
+            Dim rootElement As System.Xml.XmlElement = xmlDocument.CreateElement("root")
             rootElement.SetAttribute("synchronizesource", CInt(Me.SynchronizeSource).ToString)
             xmlDocument.AppendChild(rootElement)
 
-            Dim groupRelationsElement As Xml.XmlElement = xmlDocument.CreateElement("grouprelations")
+            Dim groupRelationsElement As System.Xml.XmlElement = xmlDocument.CreateElement("grouprelations")
             rootElement.AppendChild(groupRelationsElement)
 
             Dim gnl As GroupRelation
-            Dim groupElement As Xml.XmlElement
+            Dim groupElement As System.Xml.XmlElement
             For Each gnl In Me
                 groupElement = xmlDocument.CreateElement("group")
                 groupElement.SetAttribute("sid", gnl.Sid)
                 groupRelationsElement.AppendChild(groupElement)
                 For Each cnl As GroupRelationChild In gnl
-                    Dim childNode As Xml.XmlElement = xmlDocument.CreateElement("childgroup")
+                    Dim childNode As System.Xml.XmlElement = xmlDocument.CreateElement("childgroup")
                     childNode.SetAttribute("sid", cnl.Sid)
                     groupElement.AppendChild(childNode)
                 Next

@@ -105,21 +105,21 @@ Namespace Objects.Synchronization
         Public Function ToXmlDocument() As Xml.XmlDocument
             Dim xmlDocument As New Xml.XmlDocument
             xmlDocument.AppendChild(xmlDocument.CreateXmlDeclaration("1.0", "utf-8", ""))
-            Dim rootElement As Xml.XmlElement = xmlDocument.CreateElement("root")
+            Dim rootElement As System.Xml.XmlElement = xmlDocument.CreateElement("root")
             rootElement.SetAttribute("synchronizesource", CInt(Me.SynchronizeSource).ToString)
             xmlDocument.AppendChild(rootElement)
 
-            Dim userRelationsElement As Xml.XmlElement = xmlDocument.CreateElement("userrelations")
+            Dim userRelationsElement As System.Xml.XmlElement = xmlDocument.CreateElement("userrelations")
             rootElement.AppendChild(userRelationsElement)
 
             Dim gnl As UserRelation
-            Dim userElement As Xml.XmlElement
+            Dim userElement As System.Xml.XmlElement
             For Each gnl In Me
                 userElement = xmlDocument.CreateElement("group")
                 userElement.SetAttribute("sid", gnl.Sid)
                 userRelationsElement.AppendChild(userElement)
                 For Each cnl As UserRelationChild In gnl
-                    Dim childNode As Xml.XmlElement = xmlDocument.CreateElement("user")
+                    Dim childNode As System.Xml.XmlElement = xmlDocument.CreateElement("user")
                     childNode.SetAttribute("sid", cnl.Sid)
                     userElement.AppendChild(childNode)
                 Next

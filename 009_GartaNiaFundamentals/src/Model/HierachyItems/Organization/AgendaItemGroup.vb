@@ -21,13 +21,13 @@ Namespace Model.HierachyItems.Organization
         ''' The attribute names must match those read in FromXml, or values are lost on a round
         ''' trip.
         ''' </summary>
-        Friend Sub ToXml(ByRef currentElement As Xml.XmlElement)
+        Friend Sub ToXml(ByRef currentElement As System.Xml.XmlElement)
             SetAttribute(currentElement, "expanded", Expanded)
             SetAttribute(currentElement, "subitemsNumber", SubitemsNumber)
             SetAttribute(currentElement, "familyAgendaItemId", FamilyAgendaItemId)
         End Sub
 
-        Friend Sub FromXml(currentElement As Xml.XmlElement)
+        Friend Sub FromXml(currentElement As System.Xml.XmlElement)
             Expanded = GetBoolean(currentElement, "expanded")
             SubitemsNumber = GetInteger(currentElement, "subitemsNumber")
             FamilyAgendaItemId = GetInteger(currentElement, "familyAgendaItemId")

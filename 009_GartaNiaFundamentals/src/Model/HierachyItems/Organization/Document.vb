@@ -892,7 +892,7 @@ Namespace Model.HierachyItems.Organization
                 AndAlso currentElement.Item("agendaItem") IsNot Nothing _
                 AndAlso TypeOf Me.Provider Is Providers.Offline.Provider = False _
                 Then _
-                Me.AgendaItem = Agenda.AgendaItem.FromXml(Me.Provider, CType(currentElement.Item("agendaItem").FirstChild, Xml.XmlElement))
+                Me.AgendaItem = Agenda.AgendaItem.FromXml(Me.Provider, CType(currentElement.Item("agendaItem").FirstChild, System.Xml.XmlElement))
 
             If currentElement.Attributes("useAsSource") IsNot Nothing _
                  Then Me.UseAsSource = SerializableObject.GetBoolean(currentElement, "useAsSource")

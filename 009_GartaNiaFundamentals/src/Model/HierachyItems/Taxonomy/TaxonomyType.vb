@@ -83,8 +83,8 @@ Namespace Model.HierachyItems.Taxonomy
 
 #Region "Serialization"
 
-        Public Overrides Function ToXml(parentElement As Xml.XmlElement) As Xml.XmlElement
-            Dim currentElement As Xml.XmlElement = MyBase.ToXml(parentElement)
+        Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+            Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
             SetAttribute(currentElement, "taxonomyTypeId", Me.TaxonomyTypeId)
             SetAttribute(currentElement, "tableId", Me.TableId)
@@ -99,7 +99,7 @@ Namespace Model.HierachyItems.Taxonomy
             Return currentElement
         End Function
 
-        Public Shared Shadows Function FromXml(provider As Provider, currentElement As Xml.XmlElement) As TaxonomyType
+        Public Shared Shadows Function FromXml(provider As Provider, currentElement As System.Xml.XmlElement) As TaxonomyType
             Dim taxonomyType As New TaxonomyType(provider)
 
             If (currentElement Is Nothing) Then

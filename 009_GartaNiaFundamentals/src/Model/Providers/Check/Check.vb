@@ -14,7 +14,7 @@ Namespace Model.Providers.Check
         ''' <summary>
         ''' Delegates to the model's shared FromXml with this provider.
         ''' </summary>
-        Public Overrides Function FromXml(currentElement As Xml.XmlElement) As Model.Check.Check
+        Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As Model.Check.Check
             Return Model.Check.Check.FromXml(Provider, currentElement)
         End Function
     End Class

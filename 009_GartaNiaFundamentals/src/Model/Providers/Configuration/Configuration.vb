@@ -31,7 +31,7 @@ Namespace Model.Providers.Configuration
             MyBase.New(provider)
         End Sub
 
-        Public Overrides Function FromXml(currentElement As Xml.XmlElement) As Model.Configuration.Configuration
+        Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As Model.Configuration.Configuration
             Return Model.Configuration.Configuration.FromXml(Provider, currentElement)
         End Function
     End Class

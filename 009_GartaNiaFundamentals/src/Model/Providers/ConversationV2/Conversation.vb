@@ -32,7 +32,7 @@ Namespace Model.Providers.ConversationV2
             MyBase.New(provider)
         End Sub
 
-        Public Overrides Function FromXml(currentElement As Xml.XmlElement) As Model.ConversationV2.Conversation
+        Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As Model.ConversationV2.Conversation
             Return Model.ConversationV2.Conversation.FromXml(Provider, currentElement)
         End Function
     End Class

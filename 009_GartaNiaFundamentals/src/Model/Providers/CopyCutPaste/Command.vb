@@ -29,7 +29,7 @@ Namespace Model.Providers.CopyCutPaste
             MyBase.New(provider)
         End Sub
 
-        Public Overrides Function FromXml(currentElement As Xml.XmlElement) As Model.CopyCutPaste.ObjectIdent
+        Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As Model.CopyCutPaste.ObjectIdent
             Return Model.CopyCutPaste.ObjectIdent.FromXml(Provider, currentElement)
         End Function
     End Class

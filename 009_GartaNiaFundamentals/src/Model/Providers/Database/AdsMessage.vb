@@ -102,7 +102,7 @@ Namespace Model.Providers.Database
     ''' Copies one row into a message. LoadById fills its fields inline, so a new field must be
     ''' copied there as well.
     ''' </summary>
-    Private Sub FillProperties(ByVal ObjectData As LicenseManager.AdsMessage, ByVal dr As AdsMessageLoadAll)
+    Private Sub FillProperties(ByVal ObjectData As GartaNia.Fundamentals.Model.LicenseManager.AdsMessage, ByVal dr As AdsMessageLoadAll)
       With ObjectData
         .MessageId = dr.MessageId
         .Version = dr.Version
@@ -130,7 +130,7 @@ Namespace Model.Providers.Database
     ''' Returns every row the procedure gives, with no filtering on Enabled in this code. An empty
     ''' result yields an empty list.
     ''' </summary>
-    Public Overrides Function LoadAll() As GartaNiaObjectList(Of LicenseManager.AdsMessage)
+    Public Overrides Function LoadAll() As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.AdsMessage)
       Dim Messages As New GartaNiaObjectList(Of LicenseManager.AdsMessage)
       Dim dr As AdsMessageLoadAll = Nothing
 
@@ -175,7 +175,7 @@ Namespace Model.Providers.Database
     ''' <summary>
     ''' Inserts or updates a message and returns the id that AdsMessage_Save hands back with RETURN.
     ''' </summary>
-    Public Overrides Function Save(ByVal adsMessage As LicenseManager.AdsMessage) As Integer
+    Public Overrides Function Save(ByVal adsMessage As GartaNia.Fundamentals.Model.LicenseManager.AdsMessage) As Integer
       Dim conn As SqlConnection = New SqlConnection(DatabaseProvider.ConnectionString)
       Dim comm As New SqlCommand("AdsMessage_Save", conn)
 
@@ -260,7 +260,7 @@ Namespace Model.Providers.Database
 
 #End Region
 
-    Private Sub FillProperties(ByVal ObjectData As LicenseManager.AdsMessage, ByVal dr As AdsMessageLoadByCustomer)
+    Private Sub FillProperties(ByVal ObjectData As GartaNia.Fundamentals.Model.LicenseManager.AdsMessage, ByVal dr As AdsMessageLoadByCustomer)
       With ObjectData
         .MessageId = dr.MessageId
         .Version = dr.Version
@@ -292,7 +292,7 @@ Namespace Model.Providers.Database
     ''' Never returns Nothing. If no row matches, a new AdsMessage with its initial values is
     ''' returned, so callers cannot test for Nothing the way they can with LoadById.
     ''' </summary>
-    Public Overrides Function LoadByCustomer(ByVal customerName As String, ByVal encryptedDatabaseNameHash As Byte()) As LicenseManager.AdsMessage
+    Public Overrides Function LoadByCustomer(ByVal customerName As String, ByVal encryptedDatabaseNameHash As Byte()) As GartaNia.Fundamentals.Model.LicenseManager.AdsMessage
       Dim adsMessage As LicenseManager.AdsMessage = New LicenseManager.AdsMessage(DatabaseProvider)
       Dim dr As AdsMessageLoadByCustomer = Nothing
 
@@ -385,7 +385,7 @@ Namespace Model.Providers.Database
     ''' <summary>
     ''' Returns Nothing when no message has this id.
     ''' </summary>
-    Public Overrides Function LoadById(ByVal adsMessageId As Integer) As LicenseManager.AdsMessage
+    Public Overrides Function LoadById(ByVal adsMessageId As Integer) As GartaNia.Fundamentals.Model.LicenseManager.AdsMessage
       Dim adsMessage As LicenseManager.AdsMessage = Nothing
       Dim dr As AdsMessageLoadById = Nothing
 

@@ -191,7 +191,7 @@ Namespace Model.Providers.Database
         ''' closing it also closes the connection.
         ''' </summary>
         Private Function ContactSearch_DR(recordIdString As String, query As String, systemQuery As String, tableId As Enums.TableId, loadRelatedContacts As Boolean, bothWays As Boolean, checkPermissions As Boolean, canViewDisabledContacts As Boolean,
-                                        usePhoneticSearch As Boolean, searchSource As GartaNia.Fundamentals.Model.AddressBook.Contact.SearchSource, searchPreferences As Preferences.AddressBookSearchUserPreferences, explorerViewType As Enums.AB_ExplorerViewType, cvrString As String, cprString As String, onlyWithGeometry As Boolean) As SqlDataReader
+                                        usePhoneticSearch As Boolean, searchSource As GartaNia.Fundamentals.Model.AddressBook.Contact.SearchSource, searchPreferences As GartaNia.Fundamentals.Model.Preferences.AddressBookSearchUserPreferences, explorerViewType As Enums.AB_ExplorerViewType, cvrString As String, cprString As String, onlyWithGeometry As Boolean) As SqlDataReader
 
             Dim connection As SqlConnection = New SqlConnection(DatabaseProvider.ConnectionString)
             Dim command As SqlCommand = New SqlCommand("dtSearch_SearchContact", connection)

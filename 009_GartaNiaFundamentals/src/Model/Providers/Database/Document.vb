@@ -148,7 +148,7 @@ Namespace Model.Providers.Database
       Throw New NotImplementedException()
     End Function
 
-    Public Overrides Function CreateDocumentFromTemplate(document As Fundamentals.Model.Document, address As Users.Address, emailAddress As Users.EmailAddress, phone As Users.Phone, recordId As Integer, tableId As Fundamentals.Enums.TableId, cultureName As String, userTemplate As String, copyPartsToParentFile As Part.Part.CopyPartsFromDocumentToParentFile) As Fundamentals.Model.Document
+    Public Overrides Function CreateDocumentFromTemplate(document As Fundamentals.Model.Document, address As GartaNia.Fundamentals.Model.Users.Address, emailAddress As GartaNia.Fundamentals.Model.Users.EmailAddress, phone As GartaNia.Fundamentals.Model.Users.Phone, recordId As Integer, tableId As Fundamentals.Enums.TableId, cultureName As String, userTemplate As String, copyPartsToParentFile As Part.Part.CopyPartsFromDocumentToParentFile) As Fundamentals.Model.Document
       Throw New NotImplementedException()
     End Function
 

@@ -12,7 +12,7 @@ Namespace Model.Providers.Database
   Public Class DocumentFlowType
     Inherits Providers.DocumentFlowType
 
-    Private _License As License.License
+    Private _License As GartaNia.Fundamentals.Model.License.License
 
     Public Sub New(ByVal provider As Provider)
       MyBase.New(provider)
@@ -27,7 +27,7 @@ Namespace Model.Providers.Database
     ''' <summary>
     ''' Fetched on first use and then kept for the life of this instance.
     ''' </summary>
-    Private ReadOnly Property License As License.License
+    Private ReadOnly Property License As GartaNia.Fundamentals.Model.License.License
       Get
         If _License Is Nothing Then
           _License = Model.License.License.GetLicense(Me.DatabaseProvider, Model.License.License.TypeCorrectLicenseKey.Unknown, String.Empty)

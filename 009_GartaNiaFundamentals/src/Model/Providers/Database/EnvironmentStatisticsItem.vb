@@ -22,7 +22,7 @@ Namespace Model.Providers.Database
         ''' Saves one item under the given customer and database names and returns the procedure's
         ''' RETURN value, which is 0 if it has none. The connection is closed in Finally.
         ''' </summary>
-        Public Overrides Function Save(ByVal environmentStatisticsItem As LicenseManager.EnvironmentStatisticsItem, ByVal customerName As String, ByVal databaseName As String) As Integer
+        Public Overrides Function Save(ByVal environmentStatisticsItem As GartaNia.Fundamentals.Model.LicenseManager.EnvironmentStatisticsItem, ByVal customerName As String, ByVal databaseName As String) As Integer
             Dim CN As New SqlConnection(DatabaseProvider.ConnectionString)
             Dim CM As New SqlCommand("EnvironmentStatisticsItem_Save", CN)
             Try

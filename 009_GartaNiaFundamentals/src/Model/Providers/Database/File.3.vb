@@ -231,7 +231,7 @@ Namespace Model.Providers.Database
         ''' <summary>
         ''' Maps a row from File_LoadMyOpenFiles onto a tree node for a file.
         ''' </summary>
-        Private Sub FillProperties(ByVal objectData As Nodes.File, ByVal dr As File_LoadMyOpenFiles)
+        Private Sub FillProperties(ByVal objectData As GartaNia.Fundamentals.Model.Nodes.File, ByVal dr As File_LoadMyOpenFiles)
 
             With objectData
                 .FileId = dr.Id
@@ -317,7 +317,7 @@ Namespace Model.Providers.Database
         ''' Unlike the own-files and department loaders, this one sets no TypeName, IsInFavourites
         ''' or LastUsed.
         ''' </summary>
-        Private Sub FillProperties(ByVal objectData As Nodes.File, ByVal dr As File_LoadOthersOpenFiles)
+        Private Sub FillProperties(ByVal objectData As GartaNia.Fundamentals.Model.Nodes.File, ByVal dr As File_LoadOthersOpenFiles)
             With objectData
                 .FileId = dr.Id
                 .Parent = dr.ParentId
@@ -398,7 +398,7 @@ Namespace Model.Providers.Database
         ''' Maps a row from File_LoadFilesByOrganizationalUnit. It sets the same fields as the
         ''' others-open-files mapping.
         ''' </summary>
-        Private Sub FillProperties(ByVal objectData As Nodes.File, ByVal dr As File_LoadFilesByOrganizationalUnit)
+        Private Sub FillProperties(ByVal objectData As GartaNia.Fundamentals.Model.Nodes.File, ByVal dr As File_LoadFilesByOrganizationalUnit)
             With objectData
                 .FileId = dr.Id
                 .Parent = dr.ParentId
@@ -477,7 +477,7 @@ Namespace Model.Providers.Database
         ''' Maps a row from File_LoadDepartmentFiles. It sets the same fields as the own-open-files
         ''' mapping.
         ''' </summary>
-        Private Sub FillProperties(ByVal objectData As Nodes.File, ByVal dr As File_LoadDepartmentFiles)
+        Private Sub FillProperties(ByVal objectData As GartaNia.Fundamentals.Model.Nodes.File, ByVal dr As File_LoadDepartmentFiles)
             With objectData
                 .FileId = dr.Id
                 .Parent = dr.ParentId

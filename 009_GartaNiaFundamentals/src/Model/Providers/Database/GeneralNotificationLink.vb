@@ -26,7 +26,7 @@ Namespace Model.Providers.Database
         ''' Returns Nothing when the procedure yields no row. If more than one row comes back, only
         ''' the first is mapped.
         ''' </summary>
-        Public Overrides Function LoadById(GeneralNotificationLinkId As Integer) As Notification.GeneralNotificationLink
+        Public Overrides Function LoadById(GeneralNotificationLinkId As Integer) As GartaNia.Fundamentals.Model.Notification.GeneralNotificationLink
             Dim checkData As GeneralNotificationLinkLoadById = Nothing
             Dim oObject As Notification.GeneralNotificationLink = Nothing
 
@@ -53,7 +53,7 @@ Namespace Model.Providers.Database
             Return oObject
         End Function
 
-        Private Sub FillProperties(ObjectData As Notification.GeneralNotificationLink, dr As GeneralNotificationLinkLoadById)
+        Private Sub FillProperties(ObjectData As GartaNia.Fundamentals.Model.Notification.GeneralNotificationLink, dr As GeneralNotificationLinkLoadById)
             With ObjectData
                 .GeneralNotificationLinkId = dr.GeneralNotificationLinkId
                 .Name = dr.Name
@@ -133,7 +133,7 @@ Namespace Model.Providers.Database
 
         End Function
 
-        Public Overrides Function Save(GeneralNotificationLink As Notification.GeneralNotificationLink) As Integer
+        Public Overrides Function Save(GeneralNotificationLink As GartaNia.Fundamentals.Model.Notification.GeneralNotificationLink) As Integer
             Dim connection As New SqlConnection(DatabaseProvider.ConnectionString)
             Dim command As New SqlCommand("GeneralNotificationLink_Save", connection)
 

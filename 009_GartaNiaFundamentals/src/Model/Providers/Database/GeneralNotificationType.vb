@@ -25,7 +25,7 @@ Namespace Model.Providers.Database
         ''' <summary>
         ''' Returns Nothing when no row matches the id. Only the first row returned is mapped.
         ''' </summary>
-        Public Overrides Function LoadById(GeneralNotificationTypeId As Integer) As Notification.GeneralNotificationType
+        Public Overrides Function LoadById(GeneralNotificationTypeId As Integer) As GartaNia.Fundamentals.Model.Notification.GeneralNotificationType
             Dim checkData As GeneralNotificationTypeLoadById = Nothing
             Dim oObject As Notification.GeneralNotificationType = Nothing
 
@@ -56,13 +56,13 @@ Namespace Model.Providers.Database
         ''' There are two overloads because the single-row and all-rows wrappers are separate types
         ''' that expose the same two columns.
         ''' </summary>
-        Private Sub FillProperties(ObjectData As Notification.GeneralNotificationType, dr As GeneralNotificationTypeLoadById)
+        Private Sub FillProperties(ObjectData As GartaNia.Fundamentals.Model.Notification.GeneralNotificationType, dr As GeneralNotificationTypeLoadById)
             With ObjectData
                 .GeneralNotificationTypeId = dr.GeneralNotificationTypeId
                 .Name = dr.Name
             End With
         End Sub
-        Private Sub FillProperties(ObjectData As Notification.GeneralNotificationType, dr As GeneralNotificationTypeLoadAll)
+        Private Sub FillProperties(ObjectData As GartaNia.Fundamentals.Model.Notification.GeneralNotificationType, dr As GeneralNotificationTypeLoadAll)
             With ObjectData
                 .GeneralNotificationTypeId = dr.GeneralNotificationTypeId
                 .Name = dr.Name
@@ -72,7 +72,7 @@ Namespace Model.Providers.Database
         ''' An empty result gives an empty list, never Nothing. Each row gets its own new object, so
         ''' no two list entries share an instance.
         ''' </summary>
-        Public Overrides Function LoadAll() As GartaNiaObjectList(Of Notification.GeneralNotificationType)
+        Public Overrides Function LoadAll() As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Notification.GeneralNotificationType)
             Dim classList As New GartaNiaObjectList(Of Notification.GeneralNotificationType)
             Dim checkData As GeneralNotificationTypeLoadAll = Nothing
             Dim oObject As Notification.GeneralNotificationType = Nothing
@@ -195,7 +195,7 @@ Namespace Model.Providers.Database
             Return CType(command.Parameters("@ReturnId").Value, Boolean)
         End Function
 
-        Public Overrides Function Save(GeneralNotificationType As Notification.GeneralNotificationType) As Integer
+        Public Overrides Function Save(GeneralNotificationType As GartaNia.Fundamentals.Model.Notification.GeneralNotificationType) As Integer
             Dim connection As New SqlConnection(DatabaseProvider.ConnectionString)
             Dim command As New SqlCommand("GeneralNotificationType_Save", connection)
 

@@ -69,7 +69,7 @@ Namespace Model.Providers.Database
         ''' LicenseKey is stored encrypted. It is decrypted here with the same key string that Save
         ''' passes to EncryptData, so the two must stay identical or loaded keys will not decrypt.
         ''' </summary>
-        Private Sub FillProperties(ObjectData As LicenseManager.Installation, dr As InstallationLoadByCustomerId)
+        Private Sub FillProperties(ObjectData As GartaNia.Fundamentals.Model.LicenseManager.Installation, dr As InstallationLoadByCustomerId)
 
             ObjectData.InstallationId = dr.ID
             ObjectData.CustomerId = dr.CustomerId
@@ -236,7 +236,7 @@ Namespace Model.Providers.Database
         ''' Returns Nothing when no installation has this id, because ObjectData is only assigned
         ''' inside the If.
         ''' </summary>
-        Public Overrides Function LoadById(installationId As Integer) As LicenseManager.Installation
+        Public Overrides Function LoadById(installationId As Integer) As GartaNia.Fundamentals.Model.LicenseManager.Installation
 
             Dim ObjectData As LicenseManager.Installation
 
@@ -269,7 +269,7 @@ Namespace Model.Providers.Database
         ''' Same mapping and same decryption key as the other FillProperties overloads; change them
         ''' together.
         ''' </summary>
-        Private Sub FillProperties(ObjectData As LicenseManager.Installation, dr As InstallationLoadById)
+        Private Sub FillProperties(ObjectData As GartaNia.Fundamentals.Model.LicenseManager.Installation, dr As InstallationLoadById)
 
             With ObjectData
                 .InstallationId = dr.ID
@@ -503,7 +503,7 @@ Namespace Model.Providers.Database
         ''' the id. The license key is always re-encrypted from GetLicenseKeyXML, so the stored key
         ''' is regenerated on every save.
         ''' </summary>
-        Public Overrides Function Save(Installation As LicenseManager.Installation) As Integer
+        Public Overrides Function Save(Installation As GartaNia.Fundamentals.Model.LicenseManager.Installation) As Integer
 
             Dim cn As SqlClient.SqlConnection = New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
             Dim cm As SqlClient.SqlCommand = New SqlClient.SqlCommand("Installation_Save", cn)
@@ -704,7 +704,7 @@ Namespace Model.Providers.Database
         ''' Nothing: with no matching row the caller gets a new, unfilled Installation, unlike
         ''' LoadById.
         ''' </summary>
-        Public Overrides Function LoadByCustomer(customerName As String, encryptedDatabaseNameHash As Byte()) As LicenseManager.Installation
+        Public Overrides Function LoadByCustomer(customerName As String, encryptedDatabaseNameHash As Byte()) As GartaNia.Fundamentals.Model.LicenseManager.Installation
 
             ' This instance is what is returned when no row matches, so callers have to inspect
             ' its properties to see whether anything was found.
@@ -766,7 +766,7 @@ Namespace Model.Providers.Database
         ''' Same mapping and same decryption key as the other FillProperties overloads; change them
         ''' together.
         ''' </summary>
-        Private Sub FillProperties(ObjectData As LicenseManager.Installation, dr As InstallationLoadByCustomer)
+        Private Sub FillProperties(ObjectData As GartaNia.Fundamentals.Model.LicenseManager.Installation, dr As InstallationLoadByCustomer)
 
             ObjectData.InstallationId = dr.ID
             ObjectData.CustomerId = dr.CustomerId

@@ -58,7 +58,7 @@ Namespace Model.Providers.Database
         End Function
 
 
-        Private Sub FillProperties(ObjectData As LicenseManager.InstallationHistory, dr As InstallationHistoryLoadByInstallationId)
+        Private Sub FillProperties(ObjectData As GartaNia.Fundamentals.Model.LicenseManager.InstallationHistory, dr As InstallationHistoryLoadByInstallationId)
 
             ObjectData.InstallationId = dr.InstallationId
             ObjectData.Version = dr.Version

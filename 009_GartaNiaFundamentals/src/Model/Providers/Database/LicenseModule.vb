@@ -48,7 +48,7 @@ Namespace Model.Providers.Database
         ''' Returns Nothing when no row matches. Only the first row is read, and the Finally closes
         ''' the reader and its connection even if mapping throws.
         ''' </summary>
-        Public Overrides Function LoadById(ByVal licenseModuleId As Integer) As LicenseManager.LicenseModule
+        Public Overrides Function LoadById(ByVal licenseModuleId As Integer) As GartaNia.Fundamentals.Model.LicenseManager.LicenseModule
             Dim licenseModule As LicenseManager.LicenseModule = Nothing
             Dim dr As LicenseModuleLoadById = Nothing
             Try
@@ -69,7 +69,7 @@ Namespace Model.Providers.Database
         ''' The FillProperties overloads are chosen by the wrapper type, and the three LicenseModule
         ''' versions have the same body. A change to the mapping has to be made in all three.
         ''' </summary>
-        Private Sub FillProperties(ByVal ObjectData As LicenseManager.LicenseModule, ByVal dr As LicenseModuleLoadById)
+        Private Sub FillProperties(ByVal ObjectData As GartaNia.Fundamentals.Model.LicenseManager.LicenseModule, ByVal dr As LicenseModuleLoadById)
             ObjectData.LicenseModuleId = dr.ID
             ObjectData.LicenseId = dr.LicenseId
             ObjectData.ModuleId = dr.ModuleId
@@ -96,7 +96,7 @@ Namespace Model.Providers.Database
         ''' <summary>
         ''' Returns an empty list, never Nothing, when the license has no modules.
         ''' </summary>
-        Public Overrides Function LoadByLicenseId(licenseId As Integer) As GartaNiaObjectList(Of LicenseManager.LicenseModule)
+        Public Overrides Function LoadByLicenseId(licenseId As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.LicenseModule)
             Dim licmodList As New GartaNiaObjectList(Of LicenseManager.LicenseModule)
             Dim dr As LicenseModuleLoadByLicenseId = Nothing
             Try
@@ -114,7 +114,7 @@ Namespace Model.Providers.Database
 
             Return licmodList
         End Function 'LoadByLicenseId
-        Private Sub FillProperties(ByVal ObjectData As LicenseManager.LicenseModule, ByVal dr As LicenseModuleLoadByLicenseId)
+        Private Sub FillProperties(ByVal ObjectData As GartaNia.Fundamentals.Model.LicenseManager.LicenseModule, ByVal dr As LicenseModuleLoadByLicenseId)
             ObjectData.LicenseModuleId = dr.ID
             ObjectData.LicenseId = dr.LicenseId
             ObjectData.ModuleId = dr.ModuleId
@@ -138,13 +138,13 @@ Namespace Model.Providers.Database
         ''' LicenseModule_LoadAllowedModules unchanged, and an empty list is returned when nothing
         ''' matches.
         ''' </summary>
-        Public Overrides Function LoadAllowedModules(licenseId As Integer, moduleId As Integer) As GartaNiaObjectList(Of LicenseManager.Module)
-            Dim modList As New GartaNiaObjectList(Of LicenseManager.Module)
+        Public Overrides Function LoadAllowedModules(licenseId As Integer, moduleId As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.[Module])
+            Dim modList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.[Module])
             Dim dr As LicenseModuleLoadAllowedModules = Nothing
             Try
                 dr = New LicenseModuleLoadAllowedModules(LicenseModuleLoadAllowedModules_DR(licenseId, moduleId))
                 While dr.Read()
-                    Dim CurrentModule As New LicenseManager.Module(DatabaseProvider)
+                    Dim CurrentModule As New GartaNia.Fundamentals.Model.LicenseManager.[Module](DatabaseProvider)
                     FillProperties(CurrentModule, dr)
                     modList.Add(CurrentModule)
                 End While
@@ -156,7 +156,7 @@ Namespace Model.Providers.Database
 
             Return modList
         End Function 'LoadAllowedModules
-        Private Sub FillProperties(ByVal ObjectData As LicenseManager.Module, ByVal dr As LicenseModuleLoadAllowedModules)
+        Private Sub FillProperties(ByVal ObjectData As GartaNia.Fundamentals.Model.LicenseManager.[Module], ByVal dr As LicenseModuleLoadAllowedModules)
             With ObjectData
                 .ModuleId = dr.ID
 
@@ -190,7 +190,7 @@ Namespace Model.Providers.Database
         ''' Returns Nothing when the license has no row for this module. Only the first row is read
         ''' if several come back.
         ''' </summary>
-        Public Overrides Function LoadByLicenseIdModuleId(licenseId As Integer, moduleId As Integer) As LicenseManager.LicenseModule
+        Public Overrides Function LoadByLicenseIdModuleId(licenseId As Integer, moduleId As Integer) As GartaNia.Fundamentals.Model.LicenseManager.LicenseModule
             Dim licMod As LicenseManager.LicenseModule = Nothing
             Dim dr As LicenseModuleLoadByLicenseIdModuleId = Nothing
             Try
@@ -206,7 +206,7 @@ Namespace Model.Providers.Database
             End Try
             Return licMod
         End Function 'LoadByLicenseIdModuleId
-        Private Sub FillProperties(ByVal ObjectData As LicenseManager.LicenseModule, ByVal dr As LicenseModuleLoadByLicenseIdModuleId)
+        Private Sub FillProperties(ByVal ObjectData As GartaNia.Fundamentals.Model.LicenseManager.LicenseModule, ByVal dr As LicenseModuleLoadByLicenseIdModuleId)
             ObjectData.LicenseModuleId = dr.ID
             ObjectData.LicenseId = dr.LicenseId
             ObjectData.ModuleId = dr.ModuleId
@@ -226,7 +226,7 @@ Namespace Model.Providers.Database
             Return com.ExecuteReader(CommandBehavior.CloseConnection)
         End Function 'LicenseModuleLoadByLicenseIdModuleId_DR
 
-        Public Overrides Sub Save(licenseModule As LicenseManager.LicenseModule)
+        Public Overrides Sub Save(licenseModule As GartaNia.Fundamentals.Model.LicenseManager.LicenseModule)
             Dim conn As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
             Dim com As New SqlClient.SqlCommand("LicenseModule_Save", conn)
             Try
@@ -277,7 +277,7 @@ Namespace Model.Providers.Database
             End Try
         End Sub 'Save
 
-        Public Overrides Sub SaveList(licenseModuleList As GartaNiaObjectList(Of LicenseManager.LicenseModule))
+        Public Overrides Sub SaveList(licenseModuleList As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.LicenseModule))
             ' A Nothing or empty list does nothing. Every item goes through Save on its own, so an
             ' active license has its key refreshed once per module, and an exception stops the
             ' loop with the earlier items already saved.

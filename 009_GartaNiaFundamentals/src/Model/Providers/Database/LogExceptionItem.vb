@@ -22,7 +22,7 @@ Namespace Model.Providers.Database
         End Get
         End Property
 
-        Public Overrides Sub Save(ByVal exceptionItem As LicenseManager.LogExceptionItem)
+        Public Overrides Sub Save(ByVal exceptionItem As GartaNia.Fundamentals.Model.LicenseManager.LogExceptionItem)
         ' This overload alone connects through ConnectionStringWithDecupleTimeOut, while the
         ' others use ConnectionString.
         Dim cn as New SqlConnection(DatabaseProvider.ConnectionStringWithDecupleTimeOut)
@@ -69,7 +69,7 @@ Namespace Model.Providers.Database
         ''' Sends the customer name and database name hash instead of the license key, and returns
         ''' nothing.
         ''' </summary>
-        Public Overrides Sub Save(ByVal customerName As String, ByVal databaseNameHash As Byte(), ByVal exceptionItem As LicenseManager.LogExceptionItem)
+        Public Overrides Sub Save(ByVal customerName As String, ByVal databaseNameHash As Byte(), ByVal exceptionItem As GartaNia.Fundamentals.Model.LicenseManager.LogExceptionItem)
             Dim cn As New SqlConnection(DatabaseProvider.ConnectionString)
             Dim cm As New SqlCommand("LogException_SaveNew", cn)
             With cm.Parameters
@@ -101,7 +101,7 @@ Namespace Model.Providers.Database
         ''' Calls the same procedure as the overload above, but returns the id the procedure
         ''' reports.
         ''' </summary>
-        Public Overrides Function Save(ByVal installationId As Integer, ByVal exceptionItem As LicenseManager.LogExceptionItem) as Integer
+        Public Overrides Function Save(ByVal installationId As Integer, ByVal exceptionItem As GartaNia.Fundamentals.Model.LicenseManager.LogExceptionItem) as Integer
             Dim cn As New SqlConnection(DatabaseProvider.ConnectionString)
             Dim cm As New SqlCommand("LogException_SaveNew", cn)
             With cm.Parameters
@@ -144,7 +144,7 @@ Namespace Model.Providers.Database
         ''' Returns an empty list when no rows match. The Finally closes the reader, and with it the
         ''' connection, even if reading or mapping a row throws.
         ''' </summary>
-        Public Overrides Function LoadByInstallIdAndPeriod(ByVal installId As Integer, ByVal startDate As DateTime, ByVal endDate As DateTime) As GartaNiaObjectList(Of LicenseManager.LogExceptionItem)
+        Public Overrides Function LoadByInstallIdAndPeriod(ByVal installId As Integer, ByVal startDate As DateTime, ByVal endDate As DateTime) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.LogExceptionItem)
             Dim logExceptionItems as New GartaNiaObjectList(Of LicenseManager.LogExceptionItem)
             Dim dr As LogExceptionItemLoad = Nothing
             Try
@@ -186,7 +186,7 @@ Namespace Model.Providers.Database
         ''' and OSVersion fills ClientOSVersion. LogExceptionId and ReportDate come only from the
         ''' row, and no Save overload sends them.
         ''' </summary>
-        Private Sub FillProperties(ByVal objectData As LicenseManager.LogExceptionItem, ByVal dr As LogExceptionItemLoad)
+        Private Sub FillProperties(ByVal objectData As GartaNia.Fundamentals.Model.LicenseManager.LogExceptionItem, ByVal dr As LogExceptionItemLoad)
             objectData.LogExceptionId = dr.LogExceptionId
             objectData.ClientLogExceptionId = dr.ClientLogExceptionId
             ' CType to an enum does not check the value, so an unknown number from the database is

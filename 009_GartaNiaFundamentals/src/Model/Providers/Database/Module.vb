@@ -91,17 +91,17 @@ Namespace Model.Providers.Database
         ''' Returns every module row except those whose id is the MOBILE_DEVICE, COMPANY or
         ''' DEPARTMENT_USER license type. An empty result set gives an empty list, not Nothing.
         ''' </summary>
-        Public Overrides Function LoadAll() As GartaNiaObjectList(Of LicenseManager.Module)
+        Public Overrides Function LoadAll() As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.[Module])
             'Prepare Accumulation list
-            Dim list As New GartaNiaObjectList(Of LicenseManager.Module)
+            Dim list As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.[Module])
             ' Starts as Nothing so Finally can tell whether a reader was ever created. If
             ' ModuleLoadAll_DR throws, there is nothing to close.
             Dim dr As ModuleLoadAll = Nothing
             Try
                 dr = New [Module].ModuleLoadAll(ModuleLoadAll_DR())
-                Dim objectData As LicenseManager.Module
+                Dim objectData As GartaNia.Fundamentals.Model.LicenseManager.[Module]
                 While dr.Read()
-                    objectData = New LicenseManager.Module(DatabaseProvider)
+                    objectData = New GartaNia.Fundamentals.Model.LicenseManager.[Module](DatabaseProvider)
                     FillProperties(objectData, dr)
                     'List only modules, except license types which are label only in the code
                     If [Enum].IsDefined(GetType(GartaNia.Fundamentals.Model.License.LicenseType), objectData.ModuleId) Then
@@ -134,7 +134,7 @@ Namespace Model.Providers.Database
         ''' stored columns. Other ids use the row's values. The three FillProperties overloads
         ''' repeat this rule, so a change must be made in all of them.
         ''' </summary>
-        Private Sub FillProperties(ObjectData As LicenseManager.Module, dr As ModuleLoadAll)
+        Private Sub FillProperties(ObjectData As GartaNia.Fundamentals.Model.LicenseManager.[Module], dr As ModuleLoadAll)
 
             With ObjectData
                 .ModuleId = dr.ID()
@@ -178,14 +178,14 @@ Namespace Model.Providers.Database
         ''' Returns Nothing when Module_LoadById returns no row, and reads only the first row.
         ''' Unlike LoadAll, it does not filter out the label-only license types.
         ''' </summary>
-        Public Overrides Function LoadById(moduleId As Integer) As LicenseManager.Module
-            Dim result As LicenseManager.Module = Nothing
+        Public Overrides Function LoadById(moduleId As Integer) As GartaNia.Fundamentals.Model.LicenseManager.[Module]
+            Dim result As GartaNia.Fundamentals.Model.LicenseManager.[Module] = Nothing
             'Load object data
             Dim dr As ModuleLoadById = Nothing
             Try
                 dr = New [Module].ModuleLoadById(ModuleLoadById_DR(moduleId))
                 If dr.Read Then
-                    result = New LicenseManager.Module(DatabaseProvider)
+                    result = New GartaNia.Fundamentals.Model.LicenseManager.[Module](DatabaseProvider)
                     FillProperties(result, dr)
                 End If
             Finally
@@ -197,7 +197,7 @@ Namespace Model.Providers.Database
             'Return
             Return result
         End Function
-        Private Sub FillProperties(ByVal ObjectData As LicenseManager.Module, ByVal dr As ModuleLoadById)
+        Private Sub FillProperties(ByVal ObjectData As GartaNia.Fundamentals.Model.LicenseManager.[Module], ByVal dr As ModuleLoadById)
             With ObjectData
                 .ModuleId = dr.ID()
                 If [Enum].IsDefined(GetType(GartaNia.Fundamentals.Model.License.LicenseType), dr.ID()) Then
@@ -236,15 +236,15 @@ Namespace Model.Providers.Database
         ''' Lists the modules that Module_LoadByLicenseId returns for the license, without LoadAll's
         ''' license-type filter. No rows gives an empty list.
         ''' </summary>
-        Public Overrides Function LoadByLicenseId(licenseId As Integer) As GartaNiaObjectList(Of LicenseManager.Module)
+        Public Overrides Function LoadByLicenseId(licenseId As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.[Module])
             'Prepare Accumulation list
-            Dim list As New GartaNiaObjectList(Of LicenseManager.Module)
+            Dim list As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.[Module])
             Dim dr As ModuleLoadByLicenseId = Nothing
             Try
                 dr = New [Module].ModuleLoadByLicenseId(ModuleLoadByLicenseId_DR(licenseId))
-                Dim objectData As LicenseManager.Module
+                Dim objectData As GartaNia.Fundamentals.Model.LicenseManager.[Module]
                 While dr.Read()
-                    objectData = New LicenseManager.Module(DatabaseProvider)
+                    objectData = New GartaNia.Fundamentals.Model.LicenseManager.[Module](DatabaseProvider)
                     FillProperties(objectData, dr)
 
                     list.Add(objectData)
@@ -258,7 +258,7 @@ Namespace Model.Providers.Database
             'Return filled list
             Return list
         End Function
-        Private Sub FillProperties(ObjectData As LicenseManager.Module, dr As ModuleLoadByLicenseId)
+        Private Sub FillProperties(ObjectData As GartaNia.Fundamentals.Model.LicenseManager.[Module], dr As ModuleLoadByLicenseId)
 
             With ObjectData
                 .ModuleId = dr.ID()
@@ -302,7 +302,7 @@ Namespace Model.Providers.Database
         ''' <summary>
         ''' Returns the procedure's RETURN value as the module id, not the number of rows affected.
         ''' </summary>
-        Public Overrides Function Save([module] As LicenseManager.Module) As Integer
+        Public Overrides Function Save([module] As GartaNia.Fundamentals.Model.LicenseManager.[Module]) As Integer
 
             ' declare database connection
             Dim conn As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)

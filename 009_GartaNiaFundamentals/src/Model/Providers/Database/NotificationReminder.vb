@@ -22,7 +22,7 @@ Namespace Model.Providers.Database
         ''' Returns one object per row from NotificationReminder_SelectByNotificationId. When there
         ''' are no rows it returns an empty list, never Nothing.
         ''' </summary>
-        Public Overrides Function LoadByNotificationId(ByVal notificationId As Integer) As GartaNiaObjectList(Of Notification.NotificationReminder)
+        Public Overrides Function LoadByNotificationId(ByVal notificationId As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Notification.NotificationReminder)
             Dim ObjectList As New GartaNiaObjectList(Of Notification.NotificationReminder)
             ' Left unassigned so that if building the reader throws, dr is still Nothing and the
             ' Finally block skips Close.
@@ -85,7 +85,7 @@ Namespace Model.Providers.Database
         ''' Takes no parameter, so which reminders are returned is left entirely to
         ''' NotificationReminder_SelectToRemind. Returns an empty list when it yields no rows.
         ''' </summary>
-        Public Overrides Function LoadToRemind() As GartaNiaObjectList(Of Notification.NotificationReminder)
+        Public Overrides Function LoadToRemind() As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Notification.NotificationReminder)
             Dim ObjectList As New GartaNiaObjectList(Of Notification.NotificationReminder)
             Dim dr As NotificationReminderSelectToRemind
             Try
@@ -107,7 +107,7 @@ Namespace Model.Providers.Database
         ''' Returns Nothing when no row matches reminderId, so callers must check before use. Only
         ''' the first row is read if the procedure returns more.
         ''' </summary>
-        Public Overrides Function LoadById(ByVal reminderId As Integer) As Notification.NotificationReminder
+        Public Overrides Function LoadById(ByVal reminderId As Integer) As GartaNia.Fundamentals.Model.Notification.NotificationReminder
             Dim ObjectData As Notification.NotificationReminder
             Dim dr As NotificationReminderLoadById
 
@@ -132,7 +132,7 @@ Namespace Model.Providers.Database
         ''' separate class. Overload resolution picks one by the type of dr, so a new field has to
         ''' be added to all three.
         ''' </summary>
-        Private Sub FillProperties(ByVal ObjectData As Notification.NotificationReminder, ByVal dr As NotificationReminderSelectByNotificationId)
+        Private Sub FillProperties(ByVal ObjectData As GartaNia.Fundamentals.Model.Notification.NotificationReminder, ByVal dr As NotificationReminderSelectByNotificationId)
             ObjectData.ReminderId = dr.ReminderId
             ObjectData.NotificationId = dr.NotificationId
             ObjectData.Active = dr.Active
@@ -142,7 +142,7 @@ Namespace Model.Providers.Database
             ObjectData.RemindOnceMore = dr.RemindOnceMore
         End Sub
 
-        Private Sub FillProperties(ByVal ObjectData As Notification.NotificationReminder, ByVal dr As NotificationReminderLoadById)
+        Private Sub FillProperties(ByVal ObjectData As GartaNia.Fundamentals.Model.Notification.NotificationReminder, ByVal dr As NotificationReminderLoadById)
             ObjectData.ReminderId = dr.ReminderId
             ObjectData.NotificationId = dr.NotificationId
             ObjectData.Active = dr.Active
@@ -152,7 +152,7 @@ Namespace Model.Providers.Database
             ObjectData.RemindOnceMore = dr.RemindOnceMore
         End Sub
 
-        Private Sub FillProperties(ByVal ObjectData As Notification.NotificationReminder, ByVal dr As NotificationReminderSelectToRemind)
+        Private Sub FillProperties(ByVal ObjectData As GartaNia.Fundamentals.Model.Notification.NotificationReminder, ByVal dr As NotificationReminderSelectToRemind)
             ObjectData.ReminderId = dr.ReminderId
             ObjectData.NotificationId = dr.NotificationId
             ObjectData.Active = dr.Active
@@ -166,7 +166,7 @@ Namespace Model.Providers.Database
         ''' Sends every field, ReminderId included, and returns the integer from the procedure's
         ''' RETURN statement.
         ''' </summary>
-        Public Overrides Function Save(ByVal notificationReminder As Notification.NotificationReminder) As Integer
+        Public Overrides Function Save(ByVal notificationReminder As GartaNia.Fundamentals.Model.Notification.NotificationReminder) As Integer
             Dim Conn As New SqlConnection(DatabaseProvider.ConnectionString)
             Dim Comm As New SqlCommand("NotificationReminder_Save", Conn)
             Try

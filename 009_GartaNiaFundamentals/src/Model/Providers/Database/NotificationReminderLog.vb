@@ -21,7 +21,7 @@ Namespace Model.Providers.Database
         ''' <summary>
         ''' Returns the integer from the RETURN statement of NotificationReminderLog_Save.
         ''' </summary>
-        Public Overrides Function Save(ByVal notificationReminderLog As Notification.NotificationReminderLog) As Integer
+        Public Overrides Function Save(ByVal notificationReminderLog As GartaNia.Fundamentals.Model.Notification.NotificationReminderLog) As Integer
             Dim Conn As New SqlConnection(DatabaseProvider.ConnectionString)
             Dim Comm As New SqlCommand("NotificationReminderLog_Save", Conn)
             Try
@@ -51,7 +51,7 @@ Namespace Model.Providers.Database
         ''' Loads every log row with no filter or paging, so the list grows with the table. Returns
         ''' an empty list when there are no rows.
         ''' </summary>
-        Public Overrides Function LoadAll() As GartaNiaObjectList(Of Notification.NotificationReminderLog)
+        Public Overrides Function LoadAll() As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Notification.NotificationReminderLog)
             Dim ObjectList As New GartaNiaObjectList(Of Notification.NotificationReminderLog)
             Dim dr As NotificationReminderLogLoadAll
             Try
@@ -70,7 +70,7 @@ Namespace Model.Providers.Database
             Return ObjectList
         End Function
 
-        Private Sub FillProperties(ByVal ObjectData As Notification.NotificationReminderLog, ByVal dr As NotificationReminderLogLoadAll)
+        Private Sub FillProperties(ByVal ObjectData As GartaNia.Fundamentals.Model.Notification.NotificationReminderLog, ByVal dr As NotificationReminderLogLoadAll)
             ObjectData.NotificationId = dr.NotificationId
             ObjectData.DateTime = dr.DateTime
             ObjectData.NotificationReminderLogId = dr.NotificationReminderLogId

@@ -24,7 +24,7 @@ Namespace Model.Providers.Database
         ''' <summary>
         ''' Returns Nothing when Price_LoadPrices returns no row. Only the first row is used.
         ''' </summary>
-        Public Overrides Function LoadPrices() As LicenseManager.Price
+        Public Overrides Function LoadPrices() As GartaNia.Fundamentals.Model.LicenseManager.Price
             Dim result As LicenseManager.Price = Nothing
             'Load object data
             Dim dr As Price_LoadPrices = Nothing
@@ -45,7 +45,7 @@ Namespace Model.Providers.Database
             'Return
             Return result
         End Function
-        Private Sub FillProperties(ByVal ObjectData As LicenseManager.Price, ByVal dr As Price_LoadPrices)
+        Private Sub FillProperties(ByVal ObjectData As GartaNia.Fundamentals.Model.LicenseManager.Price, ByVal dr As Price_LoadPrices)
             With ObjectData
                 .PriceId = dr.ID()
                 .PricePerUser = dr.PricePerUser()
@@ -78,7 +78,7 @@ Namespace Model.Providers.Database
         ''' <summary>
         ''' Returns the procedure's RETURN value as the price id. All four prices are sent as Money.
         ''' </summary>
-        Public Overrides Function Save(price As LicenseManager.Price) As Integer
+        Public Overrides Function Save(price As GartaNia.Fundamentals.Model.LicenseManager.Price) As Integer
 
             ' declare database connection
             Dim conn As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)

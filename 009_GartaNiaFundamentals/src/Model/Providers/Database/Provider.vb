@@ -1141,7 +1141,7 @@ Namespace Model.Providers.Database
         End Property
 #End Region
 #Region "User"
-        Private _User As Users.User
+        Private _User As GartaNia.Fundamentals.Model.Users.User
         Public Overrides ReadOnly Property User() As Providers.Users.User
             Get
                 If _User Is Nothing Then
@@ -1152,7 +1152,7 @@ Namespace Model.Providers.Database
         End Property
 #End Region
 #Region "Group"
-        Private _Group As Users.Group
+        Private _Group As GartaNia.Fundamentals.Model.Users.Group
         Public Overrides ReadOnly Property Group() As Providers.Users.Group
             Get
                 If _Group Is Nothing Then

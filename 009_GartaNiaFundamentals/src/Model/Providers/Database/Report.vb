@@ -49,7 +49,7 @@ Namespace Model.Providers.Database
 
             Return CheckName
         End Function
-        Public Overrides Function LoadByType(typeId As Integer, tableId As Enums.TableId, checkPermissions As Boolean) As GartaNiaObjectList(Of LicenseManager.Reporting.Report)
+        Public Overrides Function LoadByType(typeId As Integer, tableId As Enums.TableId, checkPermissions As Boolean) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report)
             Dim returnList As New GartaNiaObjectList(Of LicenseManager.Reporting.Report)
             Dim dr As Report.ReportLoadByType = Nothing
             ' The Finally closes the reader, and through CloseConnection its connection, even if
@@ -69,7 +69,7 @@ Namespace Model.Providers.Database
 
             LoadByType = returnList
         End Function
-        Public Overrides Function LoadDefinitionsByTableId(tableId As Enums.TableId) As GartaNiaObjectList(Of LicenseManager.Reporting.Report)
+        Public Overrides Function LoadDefinitionsByTableId(tableId As Enums.TableId) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report)
             ' The filter runs in memory after LoadAll has read every report, including the full
             ' definition text.
             Dim objectList = New GartaNiaObjectList(Of LicenseManager.Reporting.Report)(From x In LoadAll() Where x.TableId = tableId)
@@ -82,7 +82,7 @@ Namespace Model.Providers.Database
 
             LoadDefinitionsByTableId = objectList
         End Function
-        Public Overrides Function LoadAll() As GartaNiaObjectList(Of LicenseManager.Reporting.Report)
+        Public Overrides Function LoadAll() As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report)
             Dim returnList As New GartaNiaObjectList(Of LicenseManager.Reporting.Report)
             Dim dr As Report.ReportLoadAll = Nothing
             Try
@@ -104,7 +104,7 @@ Namespace Model.Providers.Database
         ''' This overload sets the most fields of the four and is the only one that fills
         ''' CustomerNames. ReportByteArray is never set here.
         ''' </summary>
-        Private Sub FillProperties(ObjectData As LicenseManager.Reporting.Report, dr As ReportLoadAll)
+        Private Sub FillProperties(ObjectData As GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report, dr As ReportLoadAll)
 
             ObjectData.ReportId = dr.ReportId
             ObjectData.ServerReportId = dr.ServerReportId
@@ -145,7 +145,7 @@ Namespace Model.Providers.Database
         ''' Unlike the LoadAll overload, this one does not set VersionIds, CustomerIds or
         ''' CustomerNames. They keep whatever the new Report holds.
         ''' </summary>
-        Private Sub FillProperties(ObjectData As LicenseManager.Reporting.Report, dr As ReportLoadByType)
+        Private Sub FillProperties(ObjectData As GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report, dr As ReportLoadByType)
 
             ObjectData.ReportId = dr.ReportId
             ObjectData.ServerReportId = dr.ServerReportId
@@ -181,7 +181,7 @@ Namespace Model.Providers.Database
         End Function
 
 
-        Public Overrides Function LoadById(reportId As Integer) As LicenseManager.Reporting.Report
+        Public Overrides Function LoadById(reportId As Integer) As GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report
 
             Dim Report As LicenseManager.Reporting.Report = Nothing
 
@@ -205,7 +205,7 @@ Namespace Model.Providers.Database
         ''' <summary>
         ''' This is the only overload that fills ReportByteArray. CustomerNames is not set.
         ''' </summary>
-        Private Sub FillProperties(ObjectData As LicenseManager.Reporting.Report, dr As ReportLoadById)
+        Private Sub FillProperties(ObjectData As GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report, dr As ReportLoadById)
 
             With ObjectData
                 .ReportId = dr.ReportId
@@ -255,7 +255,7 @@ Namespace Model.Providers.Database
         ''' Writes the report through Report_Save and returns the procedure's return value. It
         ''' returns 0 when no definition is available in either form.
         ''' </summary>
-        Public Overrides Function Save(report As LicenseManager.Reporting.Report) As Integer
+        Public Overrides Function Save(report As GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report) As Integer
             Dim sqlConnection As New SqlConnection(DatabaseProvider.ConnectionString)
             Dim sqlCommand As New SqlCommand("Report_Save", sqlConnection)
 
@@ -433,7 +433,7 @@ Namespace Model.Providers.Database
             ReportLoadReportDefinition_DR = sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
         End Function
 
-        Public Overrides Function LoadReportHeaders(installationId As Integer, version As String) As GartaNiaObjectList(Of LicenseManager.Reporting.Report)
+        Public Overrides Function LoadReportHeaders(installationId As Integer, version As String) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report)
             Dim returnList As New GartaNiaObjectList(Of LicenseManager.Reporting.Report)
             Dim dr As Report.ReportLoadReportHeaders = Nothing
             Try
@@ -465,7 +465,7 @@ Namespace Model.Providers.Database
             ReportLoadReportHeaders_DR = sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
         End Function
 
-        Public Overrides Function LoadReportHeaders(customerName As String, encryptedDatabaseNameHash As Byte(), version As String) As GartaNiaObjectList(Of LicenseManager.Reporting.Report)
+        Public Overrides Function LoadReportHeaders(customerName As String, encryptedDatabaseNameHash As Byte(), version As String) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report)
             Dim returnList As New GartaNiaObjectList(Of LicenseManager.Reporting.Report)
             Dim dr As Report.ReportLoadReportHeaders = Nothing
             Try
@@ -487,7 +487,7 @@ Namespace Model.Providers.Database
         ''' Header rows carry only these ten fields. Report, ReportByteArray, ParameterDefaultValues
         ''' and ShowMode keep whatever the new object holds.
         ''' </summary>
-        Private Sub FillProperties(ObjectData As LicenseManager.Reporting.Report, dr As Report.ReportLoadReportHeaders)
+        Private Sub FillProperties(ObjectData As GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report, dr As Report.ReportLoadReportHeaders)
             With ObjectData
                 .ReportId = dr.ReportId
                 .ServerReportId = dr.ServerReportId
@@ -516,12 +516,12 @@ Namespace Model.Providers.Database
             sqlConnection.Open()
             ReportLoadReportHeaders_DR = sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
         End Function
-        Public Overrides Function GenerateAndSave(report_id As Integer, parameters As GartaNiaObjectList(Of LicenseManager.Reporting.ReportParameter)) As String
+        Public Overrides Function GenerateAndSave(report_id As Integer, parameters As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.Reporting.ReportParameter)) As String
             Throw New NotImplementedException("GenerateAndSave Not Implemented ")
         End Function
 
 
-        Public Overrides Function LoadReportDefinitionByCustomer(reportId As Integer, customerName As String, encryptedDatabaseNameHash As Byte(), version As String) As LicenseManager.Reporting.Report
+        Public Overrides Function LoadReportDefinitionByCustomer(reportId As Integer, customerName As String, encryptedDatabaseNameHash As Byte(), version As String) As GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report
 
             Dim report As LicenseManager.Reporting.Report = Nothing
             Dim dr As Report.LoadDefinitionByCustomer = Nothing
@@ -564,7 +564,7 @@ Namespace Model.Providers.Database
 
         End Function
 
-        Public Overrides Function LoadReportDefinitionByInstallationId(reportId As Integer, installationId As Integer, version As String) As LicenseManager.Reporting.Report
+        Public Overrides Function LoadReportDefinitionByInstallationId(reportId As Integer, installationId As Integer, version As String) As GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report
             Dim report As LicenseManager.Reporting.Report = Nothing
             Dim dr As Report.LoadDefinitionByInstallationId = Nothing
 

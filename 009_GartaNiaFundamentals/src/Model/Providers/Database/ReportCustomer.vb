@@ -26,7 +26,7 @@ Namespace Model.Providers.Database
                     ''' Gives one ReportCustomer per row read. With no rows the list comes back
                     ''' empty, never Nothing.
                     ''' </summary>
-                    Public Overrides Function LoadByReportId(reportId As Integer) As GartaNiaObjectList(Of LicenseManager.Reporting.ReportCustomer)
+                    Public Overrides Function LoadByReportId(reportId As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.Reporting.ReportCustomer)
                         Dim returnObjectList As New GartaNiaObjectList(Of LicenseManager.Reporting.ReportCustomer)
                         Dim dr As ReportCustomerLoadByReportId
 

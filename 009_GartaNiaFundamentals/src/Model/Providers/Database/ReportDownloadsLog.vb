@@ -24,7 +24,7 @@ Namespace Model.Providers.Database
     ''' The paging values and the reference record id are passed through unchanged, and the
     ''' procedure decides which rows come back. An empty page gives an empty list.
     ''' </summary>
-    Public Overrides Function LoadReportDownloadsLog(reportId As Integer, customerId As Integer, itemsPerPage As Integer, pageIndex As Integer, referenceRecordId As Integer) As GartaNiaObjectList(Of LicenseManager.Reporting.ReportDownloadsLog)
+    Public Overrides Function LoadReportDownloadsLog(reportId As Integer, customerId As Integer, itemsPerPage As Integer, pageIndex As Integer, referenceRecordId As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.Reporting.ReportDownloadsLog)
       Dim returnObjectList As New GartaNiaObjectList(Of LicenseManager.Reporting.ReportDownloadsLog)
       Dim dr As ReportDownloadLog_LoadLog
 

@@ -30,7 +30,7 @@ Namespace Model.Providers.Database
     ''' Rows come through a reader that owns its connection. The Finally closes it, and with no rows
     ''' the list is empty.
     ''' </summary>
-    Public Overrides Function LoadByReportId(reportId As Integer) As GartaNiaObjectList(Of LicenseManager.Reporting.ReportTypeRelation)
+    Public Overrides Function LoadByReportId(reportId As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.Reporting.ReportTypeRelation)
       Dim returnObjectList As New GartaNiaObjectList(Of LicenseManager.Reporting.ReportTypeRelation)
       Dim dr As LoadByReportIdDR
 
@@ -55,7 +55,7 @@ Namespace Model.Providers.Database
     ''' Only TypeId is taken from each relation. The tableId argument applies to the whole set, and
     ''' the items' own ReportId and TableId are not sent.
     ''' </summary>
-    Public Overrides Sub Save(reportId As Integer, tableId As Enums.TableId, reportTypeRelations As GartaNiaObjectList(Of LicenseManager.Reporting.ReportTypeRelation))
+    Public Overrides Sub Save(reportId As Integer, tableId As Enums.TableId, reportTypeRelations As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.Reporting.ReportTypeRelation))
       Dim typeIdList As New List(Of String)
 
       For Each relation In reportTypeRelations

@@ -25,7 +25,7 @@ Namespace Model.Providers.Database
                     ''' Gives one ReportVersion per row read, and an empty list when there are no
                     ''' rows.
                     ''' </summary>
-                    Public Overrides Function LoadByReportId(reportId As Integer) As GartaNiaObjectList(Of LicenseManager.Reporting.ReportVersion)
+                    Public Overrides Function LoadByReportId(reportId As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.Reporting.ReportVersion)
                         Dim returnObjectList As New GartaNiaObjectList(Of LicenseManager.Reporting.ReportVersion)
                         Dim dr As ReportVersionLoadByReportId
 

@@ -203,7 +203,7 @@ Namespace Model.Providers.Database
                 Return _MandatorySettingsInTblSetting
             End Get
         End Property
-        Private Function FixIncorrectSettingsAndSaveThem(valueList As GartaNiaObjectList(Of Model.Setting.Value), listOfCorrectedValues As List(Of Model.Setting.Value), license As License.License) As Integer
+        Private Function FixIncorrectSettingsAndSaveThem(valueList As GartaNiaObjectList(Of Model.Setting.Value), listOfCorrectedValues As List(Of Model.Setting.Value), license As GartaNia.Fundamentals.Model.License.License) As Integer
             Dim countOfFixedSettings As Integer = 0
             Try
                 If valueList Is Nothing OrElse valueList.Count = 0 Then
@@ -248,7 +248,7 @@ Namespace Model.Providers.Database
             End Try
             Return countOfFixedSettings
         End Function
-        Private Function CheckExistsAndResaveSettingsFromLicenseService(valueList As GartaNiaObjectList(Of Model.Setting.Value), license As License.License) As Boolean
+        Private Function CheckExistsAndResaveSettingsFromLicenseService(valueList As GartaNiaObjectList(Of Model.Setting.Value), license As GartaNia.Fundamentals.Model.License.License) As Boolean
             Try
                 If valueList Is Nothing OrElse valueList.Count = 0 Then
                     Return False
@@ -373,7 +373,7 @@ Namespace Model.Providers.Database
         Private Sub ThrowDebugException(msg As String)
             If String.IsNullOrEmpty(msg) Then Return
         End Sub
-        Private Function GetLicenseFromDataReader(dr As SettingGetValueStrings) As License.License
+        Private Function GetLicenseFromDataReader(dr As SettingGetValueStrings) As GartaNia.Fundamentals.Model.License.License
             If dr Is Nothing Then Return Nothing
             If dr.SettingId <> SettingEnum.RegistrationInfo_License Then Return Nothing
             If String.IsNullOrEmpty(dr.Value) Then Return Nothing
@@ -397,10 +397,10 @@ Namespace Model.Providers.Database
         Private Function ValidateSetting(dr As SettingLoadById, settingEn As SettingEnum, valueUserString As String) As GartaNia.Fundamentals.Model.Setting.Value
             Return ValidateSetting(dr.Value, settingEn, valueUserString, Nothing)
         End Function
-        Private Function ValidateSetting(dr As SettingGetValueStrings, settingEn As SettingEnum, valueUserString As String, license As License.License) As GartaNia.Fundamentals.Model.Setting.Value
+        Private Function ValidateSetting(dr As SettingGetValueStrings, settingEn As SettingEnum, valueUserString As String, license As GartaNia.Fundamentals.Model.License.License) As GartaNia.Fundamentals.Model.Setting.Value
             Return ValidateSetting(dr.Value, settingEn, valueUserString, license)
         End Function
-        Private Function ValidateSetting(ByVal valueStr As String, ByVal settingEn As SettingEnum, valueUserString As String, license As License.License) As GartaNia.Fundamentals.Model.Setting.Value
+        Private Function ValidateSetting(ByVal valueStr As String, ByVal settingEn As SettingEnum, valueUserString As String, license As GartaNia.Fundamentals.Model.License.License) As GartaNia.Fundamentals.Model.Setting.Value
             Dim type As SettingValueType = Values.ValueType(settingEn)
             If type = SettingValueType.Unknown Then Return Nothing
             If type = SettingValueType.DropDownValueNew AndAlso

@@ -12,7 +12,7 @@ Namespace Model.Providers.Database
                 Return Me.Provider
             End Get
         End Property
-        Public Overrides Function Save(subscriptionUser As Subscription.SubscriptionUser) As Integer
+        Public Overrides Function Save(subscriptionUser As GartaNia.Fundamentals.Model.Subscription.SubscriptionUser) As Integer
             Dim conn As New SqlConnection(DatabaseProvider.ConnectionString)
             Dim cmd As New SqlCommand("SubscriptionUser_Save", conn)
             Try
@@ -98,7 +98,7 @@ Namespace Model.Providers.Database
             End Property
 
         End Class
-        Public Overrides Function LoadBySubscriptionId(subscriptionId As Integer) As GartaNiaObjectList(Of Subscription.SubscriptionUser)
+        Public Overrides Function LoadBySubscriptionId(subscriptionId As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Subscription.SubscriptionUser)
             Dim ResultList As New GartaNiaObjectList(Of Subscription.SubscriptionUser)
             Dim dr As SubscriptionLoadBySubscriptionId
 
@@ -119,7 +119,7 @@ Namespace Model.Providers.Database
             Return ResultList
         End Function
 
-        Private Sub FillProperties(ObjectData As Subscription.SubscriptionUser, dr As SubscriptionLoadBySubscriptionId)
+        Private Sub FillProperties(ObjectData As GartaNia.Fundamentals.Model.Subscription.SubscriptionUser, dr As SubscriptionLoadBySubscriptionId)
             ObjectData.SubscriptionUserId = dr.SubscriptionUserId
             ObjectData.SubscriptionId = dr.SubscriptionId
             ObjectData.UserId = dr.UserId

@@ -24,7 +24,7 @@ Namespace Model.Providers.Database
         ''' Returns Nothing when no row matches taskListId. InUseByNotifications is not filled here,
         ''' because this procedure's wrapper does not read that column.
         ''' </summary>
-        Public Overrides Function LoadById(ByVal taskListId As Integer) As Notification.TaskList
+        Public Overrides Function LoadById(ByVal taskListId As Integer) As GartaNia.Fundamentals.Model.Notification.TaskList
             Dim TaskList As Notification.TaskList
             Dim dr As TaskListLoadById
 
@@ -46,20 +46,20 @@ Namespace Model.Providers.Database
         ''' Sets only the id and name; InUseByNotifications keeps whatever value the new object
         ''' starts with.
         ''' </summary>
-        Private Sub FillProperties(ByVal ObjectData As Notification.TaskList, ByVal dr As TaskListLoadById)
+        Private Sub FillProperties(ByVal ObjectData As GartaNia.Fundamentals.Model.Notification.TaskList, ByVal dr As TaskListLoadById)
             ObjectData.TaskListId = dr.TaskListId
             ObjectData.Name = dr.Name
         End Sub
         ''' <summary>
         ''' Only the TaskList_SelectAll result carries InUseByNotifications.
         ''' </summary>
-        Private Sub FillProperties(ByVal ObjectData As Notification.TaskList, ByVal dr As TaskListLoadAll)
+        Private Sub FillProperties(ByVal ObjectData As GartaNia.Fundamentals.Model.Notification.TaskList, ByVal dr As TaskListLoadAll)
             ObjectData.TaskListId = dr.TaskListId
             ObjectData.Name = dr.Name
             ObjectData.InUseByNotifications = dr.InUseByNotifications
         End Sub
 
-        Public Overrides Function LoadAll() As GartaNiaObjectList(Of Notification.TaskList)
+        Public Overrides Function LoadAll() As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Notification.TaskList)
             Dim ObjectList As New GartaNiaObjectList(Of Notification.TaskList)
             Dim dr As TaskListLoadAll
             Try
@@ -164,7 +164,7 @@ Namespace Model.Providers.Database
         ''' <summary>
         ''' Sends the name and id and returns the integer from the procedure's RETURN statement.
         ''' </summary>
-        Public Overrides Function Save(ByVal TaskList As Notification.TaskList) As Integer
+        Public Overrides Function Save(ByVal TaskList As GartaNia.Fundamentals.Model.Notification.TaskList) As Integer
             Dim Conn As New SqlConnection(DatabaseProvider.ConnectionString)
             Dim Comm As New SqlCommand("TaskList_Save", Conn)
             Try

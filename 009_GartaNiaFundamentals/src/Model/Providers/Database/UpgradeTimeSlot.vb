@@ -36,7 +36,7 @@ Namespace Model.Providers.Database
     ''' <summary>
     ''' Inserts or updates a slot and returns the integer the procedure RETURNs.
     ''' </summary>
-    Public Overloads Overrides Function Save(ByVal upgradeTimeSlot As LicenseManager.UpgradeTimeSlot) As Integer
+    Public Overloads Overrides Function Save(ByVal upgradeTimeSlot As GartaNia.Fundamentals.Model.LicenseManager.UpgradeTimeSlot) As Integer
       Dim objConnection As New SqlConnection(DatabaseProvider.ConnectionString)
       Dim objCommand As New SqlCommand("UpgradeTimeSlot_Save", objConnection)
       Try
@@ -71,7 +71,7 @@ Namespace Model.Providers.Database
     ''' <summary>
     ''' Returns every slot the procedure yields. An empty result gives an empty list, never Nothing.
     ''' </summary>
-    Public Overloads Overrides Function LoadAll() As GartaNiaObjectList(Of LicenseManager.UpgradeTimeSlot)
+    Public Overloads Overrides Function LoadAll() As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.UpgradeTimeSlot)
       Dim mCol As New GartaNiaObjectList(Of LicenseManager.UpgradeTimeSlot)
 
       Dim dr As UpgradeTimeSlotLoadAll = Nothing
@@ -94,7 +94,7 @@ Namespace Model.Providers.Database
       Return mCol
     End Function
 
-    Private Sub FillProperties(ByVal ObjectData As LicenseManager.UpgradeTimeSlot, ByVal dr As UpgradeTimeSlotLoadAll)
+    Private Sub FillProperties(ByVal ObjectData As GartaNia.Fundamentals.Model.LicenseManager.UpgradeTimeSlot, ByVal dr As UpgradeTimeSlotLoadAll)
       With ObjectData
         .UpgradeTimeSlotId = dr.UpgradeTimeSlotId
         .Application = dr.Application
@@ -129,7 +129,7 @@ Namespace Model.Providers.Database
     ''' daysSinceNow goes to the procedure unchanged, and the procedure decides which slots count as
     ''' available.
     ''' </summary>
-    Public Overloads Overrides Function LoadAvailableTimeSlots(ByVal daysSinceNow As Integer) As GartaNiaObjectList(Of LicenseManager.UpgradeTimeSlot)
+    Public Overloads Overrides Function LoadAvailableTimeSlots(ByVal daysSinceNow As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.UpgradeTimeSlot)
       Dim mCol As New GartaNiaObjectList(Of LicenseManager.UpgradeTimeSlot)
 
       Dim dr As UpgradeTimeSlotLoadAvailableTimeSlots = Nothing
@@ -153,7 +153,7 @@ Namespace Model.Providers.Database
     ''' The mapping is the same as for LoadAll. It is a separate overload because each wrapper class
     ''' reads its own result set.
     ''' </summary>
-    Private Sub FillProperties(ByVal ObjectData As LicenseManager.UpgradeTimeSlot, ByVal dr As UpgradeTimeSlotLoadAvailableTimeSlots)
+    Private Sub FillProperties(ByVal ObjectData As GartaNia.Fundamentals.Model.LicenseManager.UpgradeTimeSlot, ByVal dr As UpgradeTimeSlotLoadAvailableTimeSlots)
       With ObjectData
         .UpgradeTimeSlotId = dr.UpgradeTimeSlotId
         .Application = dr.Application
@@ -196,7 +196,7 @@ Namespace Model.Providers.Database
     ''' The obsolete result set has no Locked column, so Locked keeps the value a new object starts
     ''' with.
     ''' </summary>
-    Private Sub FillProperties(ByVal ObjectData As LicenseManager.UpgradeTimeSlot, ByVal dr As UpgradeTimeSlotLoadObsoleteAppoinments)
+    Private Sub FillProperties(ByVal ObjectData As GartaNia.Fundamentals.Model.LicenseManager.UpgradeTimeSlot, ByVal dr As UpgradeTimeSlotLoadObsoleteAppoinments)
       With ObjectData
         .UpgradeTimeSlotId = dr.UpgradeTimeSlotId
         .Application = dr.Application
@@ -214,7 +214,7 @@ Namespace Model.Providers.Database
     ''' Uses the same loading pattern as LoadAll. daysOffset is passed to
     ''' UpgradeTimeSlot_LoadObsolete unchanged.
     ''' </summary>
-    Public Overloads Overrides Function LoadObsoleteAppoinments(ByVal daysOffset As Integer) As GartaNiaObjectList(Of LicenseManager.UpgradeTimeSlot)
+    Public Overloads Overrides Function LoadObsoleteAppoinments(ByVal daysOffset As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.UpgradeTimeSlot)
       Dim mCol As New GartaNiaObjectList(Of LicenseManager.UpgradeTimeSlot)
 
       Dim dr As UpgradeTimeSlotLoadObsoleteAppoinments = Nothing

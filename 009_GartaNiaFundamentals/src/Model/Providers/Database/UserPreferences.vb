@@ -240,7 +240,7 @@ Namespace Model.Providers.Database
                     For Each userSetting As Xml.XmlNode In userSettings
 
                         If userSetting IsNot Nothing Then
-                            Dim settingElement As Xml.XmlElement = Nothing
+                            Dim settingElement As System.Xml.XmlElement = Nothing
                             settingElement = TryCast(userSetting, XmlElement)
                             If settingElement IsNot Nothing Then
                                 ' These attributes are removed before the attribute loop, so the

@@ -43,7 +43,7 @@ Namespace Model.Providers.Database
     ''' <summary>
     ''' Returns an empty list, never Nothing, when the customer has no web servers.
     ''' </summary>
-    Public Overloads Overrides Function LoadByCustomerId(ByVal customerId As Integer) As GartaNiaObjectList(Of LicenseManager.WebServer)
+    Public Overloads Overrides Function LoadByCustomerId(ByVal customerId As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.WebServer)
       Dim mCol As New GartaNiaObjectList(Of LicenseManager.WebServer)
       Dim dr As WebServerLoadByCustomerId = Nothing
       Try
@@ -64,7 +64,7 @@ Namespace Model.Providers.Database
       Return mCol
     End Function
 
-    Private Sub FillProperties(ByVal ObjectData As LicenseManager.WebServer, ByVal dr As WebServerLoadByCustomerId)
+    Private Sub FillProperties(ByVal ObjectData As GartaNia.Fundamentals.Model.LicenseManager.WebServer, ByVal dr As WebServerLoadByCustomerId)
       With ObjectData
         .WebServerId = dr.ID
         .WebServerName = dr.WebServerName
@@ -86,7 +86,7 @@ Namespace Model.Providers.Database
     ''' Returns Nothing when no row matches webServerId. If more rows come back, only the first is
     ''' read.
     ''' </summary>
-    Public Overloads Overrides Function LoadById(ByVal webServerId As Integer) As LicenseManager.WebServer
+    Public Overloads Overrides Function LoadById(ByVal webServerId As Integer) As GartaNia.Fundamentals.Model.LicenseManager.WebServer
       Dim dr As WebServerLoadById = Nothing
       Try
         dr = New WebServerLoadById(WebServerLoadById_DR(webServerId))
@@ -103,7 +103,7 @@ Namespace Model.Providers.Database
       End Try
     End Function
 
-    Private Sub FillProperties(ByVal ObjectData As LicenseManager.WebServer, ByVal dr As WebServerLoadById)
+    Private Sub FillProperties(ByVal ObjectData As GartaNia.Fundamentals.Model.LicenseManager.WebServer, ByVal dr As WebServerLoadById)
       With ObjectData
         .WebServerId = dr.ID
         .WebServerName = dr.WebServerName
@@ -122,7 +122,7 @@ Namespace Model.Providers.Database
       Return dr
     End Function
 
-    Public Overloads Overrides Function Save(ByVal webServer As LicenseManager.WebServer) As Integer
+    Public Overloads Overrides Function Save(ByVal webServer As GartaNia.Fundamentals.Model.LicenseManager.WebServer) As Integer
       Dim objConnection As New SqlConnection(DatabaseProvider.ConnectionString)
       Dim objCommand As New SqlCommand("WebServer_Save", objConnection)
       Try

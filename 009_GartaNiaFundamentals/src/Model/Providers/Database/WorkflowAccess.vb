@@ -71,7 +71,7 @@ Public Class WorkflowAccess
     End Enum
 
     'validate the ticket with the license server
-    Protected Function ValidateByLicenseServer(ticket As String, ByRef validatedWorkflowAccess As Workflow.WorkflowAccess) As ValidationResult
+    Protected Function ValidateByLicenseServer(ticket As String, ByRef validatedWorkflowAccess As GartaNia.Fundamentals.Model.Workflow.WorkflowAccess) As ValidationResult
         Log("Validating loaded value")
         validatedWorkflowAccess = Nothing
 
@@ -160,7 +160,7 @@ Public Class WorkflowAccess
         connection.Close()
     End Sub
 
-    Public Overrides Function LoadById(workflowAccessId As Integer) As Workflow.WorkflowAccess
+    Public Overrides Function LoadById(workflowAccessId As Integer) As GartaNia.Fundamentals.Model.Workflow.WorkflowAccess
         Dim myWorkflowAccess As Workflow.WorkflowAccess = Nothing
         Dim dr As WorkflowAccessLoadById = Nothing
         Try
@@ -182,7 +182,7 @@ Public Class WorkflowAccess
         Return myWorkflowAccess
     End Function
 
-    Protected Overrides Function LoadActiveInternal() As Workflow.WorkflowAccess
+    Protected Overrides Function LoadActiveInternal() As GartaNia.Fundamentals.Model.Workflow.WorkflowAccess
         Dim myWorkflowAccess As Workflow.WorkflowAccess = Nothing
         Dim dr As WorkflowAccessLoadActive = Nothing
         Try
@@ -204,7 +204,7 @@ Public Class WorkflowAccess
         Return myWorkflowAccess
     End Function
 
-    Protected Overrides Function SaveInternal(workflowAccess As Workflow.WorkflowAccess) As Integer
+    Protected Overrides Function SaveInternal(workflowAccess As GartaNia.Fundamentals.Model.Workflow.WorkflowAccess) As Integer
         Dim connection As New SqlConnection(DatabaseProvider.ConnectionString)
         Dim command As New SqlCommand("WorkflowAccess_Save", connection)
 
@@ -229,7 +229,7 @@ Public Class WorkflowAccess
         Return workflowAccess.WorkflowAccessId
     End Function
 
-    Private Overloads Sub FillProperties(ByRef objectData As Workflow.WorkflowAccess, ByVal dr As WorkflowAccessLoadById)
+    Private Overloads Sub FillProperties(ByRef objectData As GartaNia.Fundamentals.Model.Workflow.WorkflowAccess, ByVal dr As WorkflowAccessLoadById)
         With objectData
             .WorkflowAccessId = dr.WorkflowAccessId
             .Ticket = dr.Ticket
@@ -239,7 +239,7 @@ Public Class WorkflowAccess
         End With
     End Sub
 
-    Private Overloads Sub FillProperties(ByRef objectData As Workflow.WorkflowAccess, ByVal dr As WorkflowAccessLoadActive)
+    Private Overloads Sub FillProperties(ByRef objectData As GartaNia.Fundamentals.Model.Workflow.WorkflowAccess, ByVal dr As WorkflowAccessLoadActive)
         With objectData
             .WorkflowAccessId = dr.WorkflowAccessId
             .Ticket = dr.Ticket

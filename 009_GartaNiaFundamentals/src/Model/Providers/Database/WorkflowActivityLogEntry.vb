@@ -84,7 +84,7 @@ Namespace Model.Providers.Database
       Return workflowActivityLogEntry.WorkflowActivityLogEntryId
     End Function
 
-    Public Overrides Function LoadById(WorkflowActivityLogEntryId As Integer) As Workflow.WorkflowActivityLogEntry
+    Public Overrides Function LoadById(WorkflowActivityLogEntryId As Integer) As GartaNia.Fundamentals.Model.Workflow.WorkflowActivityLogEntry
       Dim retVal As Model.Workflow.WorkflowActivityLogEntry
       Dim dr As WorkflowActivityLogEntryLoadById
       Try
@@ -130,7 +130,7 @@ Namespace Model.Providers.Database
     ''' <summary>
     ''' Returns an empty list, never Nothing, when no entries match the document version.
     ''' </summary>
-    Public Overrides Function LoadByDocumentVersion(documentVersionId As Integer) As GartaNiaObjectList(Of Workflow.WorkflowActivityLogEntry)
+    Public Overrides Function LoadByDocumentVersion(documentVersionId As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Workflow.WorkflowActivityLogEntry)
       Dim retValue As New GartaNiaObjectList(Of Model.Workflow.WorkflowActivityLogEntry)
       Dim dr As WorkflowActivityLogEntryLoadByDocumentVersion
       Try
@@ -168,7 +168,7 @@ Namespace Model.Providers.Database
     ''' Returns an empty list, never Nothing, when the item has no entries. Each entry here also
     ''' triggers a user lookup for the starter's name.
     ''' </summary>
-    Public Overrides Function LoadByTrackedItem(itemId As Integer, itemTableId As Enums.TableId) As GartaNiaObjectList(Of Workflow.WorkflowActivityLogEntry)
+    Public Overrides Function LoadByTrackedItem(itemId As Integer, itemTableId As Enums.TableId) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Workflow.WorkflowActivityLogEntry)
       Dim retValue As New GartaNiaObjectList(Of Model.Workflow.WorkflowActivityLogEntry)
       Dim dr As WorkflowActivityLogEntryLoadByTrackedItem
       Try
@@ -216,7 +216,7 @@ Namespace Model.Providers.Database
     ''' <summary>
     ''' Loads every entry in one result set and builds the whole list in memory before returning.
     ''' </summary>
-    Public Overrides Function LoadAll() As GartaNiaObjectList(Of Workflow.WorkflowActivityLogEntry)
+    Public Overrides Function LoadAll() As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Workflow.WorkflowActivityLogEntry)
       Dim retValue As New GartaNiaObjectList(Of Model.Workflow.WorkflowActivityLogEntry)
       Dim dr As WorkflowActivityLogEntryLoadAll
       Try

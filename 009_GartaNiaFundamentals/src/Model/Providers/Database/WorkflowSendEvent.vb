@@ -355,7 +355,7 @@ Public Class WorkflowSendEvent
 
 #Region "MarkAsSent"
 
-    Public Overrides Function HandleNotification(notificationId As Integer, customData As String, partList As GartaNiaObjectList(Of Part.Part)) As Boolean
+    Public Overrides Function HandleNotification(notificationId As Integer, customData As String, partList As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Part.Part)) As Boolean
         Throw New NotImplementedException()
     End Function
 

@@ -37,7 +37,7 @@ Namespace Model.Providers.DatabaseConnection
         ''' This is the XML reader, even though it sits in the Constructor region. It delegates to
         ''' the model's FromXml.
         ''' </summary>
-        Public Overrides Function FromXml(currentElement As Xml.XmlElement) As Model.DatabaseConnection.DatabaseConnection
+        Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As Model.DatabaseConnection.DatabaseConnection
             Return Model.DatabaseConnection.DatabaseConnection.FromXml(Provider, currentElement)
         End Function
 #End Region

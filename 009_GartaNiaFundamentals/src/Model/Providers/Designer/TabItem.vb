@@ -11,7 +11,7 @@ Namespace Model.Providers.Designer
             MyBase.New(provider)
         End Sub
 
-        Public Overrides Function FromXml(currentElement As Xml.XmlElement) As Model.Designer.TabItem
+        Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As Model.Designer.TabItem
             Return Model.Designer.TabItem.FromXml(Provider, currentElement)
         End Function
     End Class
@@ -26,7 +26,7 @@ Namespace Model.Providers.Designer
             MyBase.New(provider)
         End Sub
 
-        Public Overrides Function FromXml(currentElement As Xml.XmlElement) As Model.Designer.XamlControl
+        Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As Model.Designer.XamlControl
             Return Model.Designer.XamlControl.FromXml(Provider, currentElement)
         End Function
     End Class

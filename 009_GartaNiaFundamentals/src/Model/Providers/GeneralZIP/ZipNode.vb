@@ -15,7 +15,7 @@ Namespace Model.Providers.GeneralZIP
         ''' Rebuilds a node from XML through the model's factory, passing this object's Provider
         ''' along.
         ''' </summary>
-        Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.GeneralZIP.ZipNode
+        Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.GeneralZIP.ZipNode
             Return Model.GeneralZIP.ZipNode.FromXml(Me.Provider, currentElement)
         End Function
 

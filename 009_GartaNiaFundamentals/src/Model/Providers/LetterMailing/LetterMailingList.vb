@@ -52,7 +52,7 @@ Public MustInherit Class LetterMailingList
         End Get
     End Property
 
-    Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.LetterMailing.LetterMailingList
+    Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.LetterMailing.LetterMailingList
         Return Model.LetterMailing.LetterMailingList.FromXml(Provider, currentElement)
     End Function
 

@@ -39,7 +39,7 @@ Public MustInherit Class LetterMailingListEntry
         End Get
     End Property
 
-    Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.LetterMailing.LetterMailingListEntry
+    Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.LetterMailing.LetterMailingListEntry
         Return Model.LetterMailing.LetterMailingListEntry.FromXml(Provider, currentElement)
     End Function
 End Class

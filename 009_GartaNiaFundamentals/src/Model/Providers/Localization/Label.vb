@@ -46,7 +46,7 @@ Public MustInherit Class Label
     ''' Parsing lives in the model's own FromXml. This override only passes along the provider held
     ''' by the base class, so changes to the XML shape belong in the model.
     ''' </summary>
-    Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.Localization.Label
+    Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.Localization.Label
         Return Model.Localization.Label.FromXml(Provider, currentElement)
     End Function
 End Class

@@ -18,7 +18,7 @@ Public MustInherit Class LabelItem
         MyBase.New(provider)
     End Sub
 
-    Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.Localization.LabelItem
+    Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.Localization.LabelItem
         Return Model.Localization.LabelItem.FromXml(Provider, currentElement)
     End Function
 

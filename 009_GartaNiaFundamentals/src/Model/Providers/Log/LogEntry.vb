@@ -32,7 +32,7 @@ Public MustInherit Class LogEntry
         MyBase.New(provider)
     End Sub
 
-    Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.Log.LogEntry
+    Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.Log.LogEntry
         Return Model.Log.LogEntry.FromXml(Provider, currentElement)
     End Function
 

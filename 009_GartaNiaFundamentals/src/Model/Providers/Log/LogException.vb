@@ -16,7 +16,7 @@ Public MustInherit Class LogException
         MyBase.New(provider)
     End Sub
 
-    Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.Log.LogException
+    Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.Log.LogException
         Return Model.Log.LogException.FromXml(Provider, currentElement)
     End Function
 

@@ -14,7 +14,7 @@ Public MustInherit Class LogMerge
     ''' <summary>
     ''' Pass-through to the model's FromXml, with the provider from the base class.
     ''' </summary>
-    Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.Log.LogMerge
+    Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.Log.LogMerge
         Return Model.Log.LogMerge.FromXml(Provider, currentElement)
     End Function
 End Class

@@ -21,7 +21,7 @@ Namespace Model.Providers.Log
     ''' The model type does the parsing. This override only forwards the element and passes Provider
     ''' along with it.
     ''' </summary>
-    Public Overrides Function FromXml(currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.Log.ModificationLog
+    Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.Log.ModificationLog
       Return GartaNia.Fundamentals.Model.Log.ModificationLog.FromXml(Provider, currentElement)
     End Function
 

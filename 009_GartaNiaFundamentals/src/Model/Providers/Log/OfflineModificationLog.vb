@@ -12,7 +12,7 @@ Namespace Model.Providers.Log
       MyBase.New(provider)
     End Sub
 
-    Public Overrides Function FromXml(currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.Log.OfflineModificationLog
+    Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.Log.OfflineModificationLog
       Return GartaNia.Fundamentals.Model.Log.OfflineModificationLog.FromXml(Provider, currentElement)
     End Function
 

@@ -14,7 +14,7 @@ Namespace Model.Providers.MailList
       MyBase.New(provider)
     End Sub
 
-    Public Overrides Function FromXml(currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.MailList.DocumentMailList
+    Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.MailList.DocumentMailList
       Return GartaNia.Fundamentals.Model.MailList.DocumentMailList.FromXml(Provider, currentElement)
     End Function
 

@@ -13,7 +13,7 @@ Namespace Model.Providers.MailList
       MyBase.New(provider)
     End Sub
 
-    Public Overrides Function FromXml(currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.MailList.DocumentMailListPart
+    Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.MailList.DocumentMailListPart
       Return GartaNia.Fundamentals.Model.MailList.DocumentMailListPart.FromXml(Provider, currentElement)
     End Function
 

@@ -26,7 +26,7 @@ Namespace Model.Providers.MailList
       MyBase.New(provider)
     End Sub
 
-    Public Overrides Function FromXml(currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.MailList.MailListType
+    Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.MailList.MailListType
       Return GartaNia.Fundamentals.Model.MailList.MailListType.FromXml(Provider, currentElement)
     End Function
 

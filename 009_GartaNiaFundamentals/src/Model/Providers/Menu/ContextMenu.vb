@@ -15,7 +15,7 @@ Namespace Model.Providers.Menu
       MyBase.New(provider)
     End Sub
 
-    Public Overrides Function FromXml(currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.Menu.ContextMenu
+    Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.Menu.ContextMenu
       Return GartaNia.Fundamentals.Model.Menu.ContextMenu.FromXml(Provider, currentElement)
     End Function
 

@@ -13,7 +13,7 @@ Namespace Model.Providers.Menu
       MyBase.New(provider)
     End Sub
 
-    Public Overrides Function FromXml(currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.Menu.UserDefinedMenu
+    Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.Menu.UserDefinedMenu
       Return GartaNia.Fundamentals.Model.Menu.UserDefinedMenu.FromXml(Provider, currentElement)
     End Function
 

@@ -12,7 +12,7 @@ Namespace Model.Providers.Menu
       MyBase.New(provider)
     End Sub
 
-    Public Overrides Function FromXml(currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.Menu.UserDefinedMenuItem
+    Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.Menu.UserDefinedMenuItem
       Return GartaNia.Fundamentals.Model.Menu.UserDefinedMenuItem.FromXml(Provider, currentElement)
     End Function
 

@@ -17,7 +17,7 @@ Namespace Model.Providers.MetaForms
       MyBase.New(provider)
     End Sub
 
-    Public Overrides Function FromXml(currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.MetaForms.Field
+    Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.MetaForms.Field
       Return GartaNia.Fundamentals.Model.MetaForms.Field.FromXml(Provider, currentElement)
     End Function
 

@@ -12,7 +12,7 @@ Namespace Model.Providers.MetaForms
       MyBase.New(provider)
     End Sub
 
-    Public Overrides Function FromXml(currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.MetaForms.FormVersion
+    Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.MetaForms.FormVersion
       Return GartaNia.Fundamentals.Model.MetaForms.FormVersion.FromXml(Provider, currentElement)
     End Function
 

@@ -16,7 +16,7 @@ Namespace Model.Providers.MetaForms
       MyBase.New(provider)
     End Sub
 
-    Public Overrides Function FromXml(currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.MetaForms.NextFormCriteria
+    Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.MetaForms.NextFormCriteria
       Return GartaNia.Fundamentals.Model.MetaForms.NextFormCriteria.FromXml(Provider, currentElement)
     End Function
 

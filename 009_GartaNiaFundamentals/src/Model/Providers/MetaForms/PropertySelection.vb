@@ -16,7 +16,7 @@ Namespace Model.Providers.MetaForms
       MyBase.New(provider)
     End Sub
 
-    Public Overrides Function FromXml(currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.MetaForms.PropertySelection
+    Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.MetaForms.PropertySelection
       Return GartaNia.Fundamentals.Model.MetaForms.PropertySelection.FromXml(Provider, currentElement)
     End Function
 

@@ -16,7 +16,7 @@ Namespace Model.Providers.MicrosoftOfficeProperty
       MyBase.New(provider)
     End Sub
 
-    Public Overrides Function FromXml(currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.MicrosoftOfficeProperty.Property
+    Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.MicrosoftOfficeProperty.Property
       Return GartaNia.Fundamentals.Model.MicrosoftOfficeProperty.Property.FromXml(Provider, currentElement)
     End Function
 

@@ -15,7 +15,7 @@ Namespace Model.Providers.MicrosoftOfficeProperty
       MyBase.New(provider)
     End Sub
 
-    Public Overrides Function FromXml(currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.MicrosoftOfficeProperty.PropertyProfile
+    Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.MicrosoftOfficeProperty.PropertyProfile
       Return GartaNia.Fundamentals.Model.MicrosoftOfficeProperty.PropertyProfile.FromXml(Provider, currentElement)
     End Function
 

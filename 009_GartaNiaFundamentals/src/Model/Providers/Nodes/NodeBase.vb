@@ -14,7 +14,7 @@ Namespace Model.Providers.Nodes
       MyBase.New(provider)
     End Sub
 
-    Public Overrides Function FromXml(currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.Nodes.NodeBase
+    Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.Nodes.NodeBase
       Return GartaNia.Fundamentals.Model.Nodes.NodeBase.FromXml(Provider, currentElement)
     End Function
 

@@ -1019,7 +1019,7 @@ Namespace Model.Providers.Offline
                                                               ByRef documentCountFromStartRow As Integer,
                                                               ByVal publishedDocumentsOnly As Boolean,
                                                               includeFileSubNodesDocuments As Boolean,
-                                                              sortOrder As Web.DocumentListWebPartSortOrder) As GartaNiaObjectList(Of Fundamentals.Model.Document)
+                                                              sortOrder As GartaNia.Fundamentals.Model.Web.DocumentListWebPartSortOrder) As GartaNiaObjectList(Of Fundamentals.Model.Document)
 
             If SharedOnlineProvider IsNot Nothing Then
                 Return SharedOnlineProvider.Document.LoadDocumentListWebPartDocumentsByParent(parentId, parentType, loadDocumentContent, numberOfEntries, startRowDocumentId, orderBy, documentCountFromStartRow, publishedDocumentsOnly, includeFileSubNodesDocuments, sortOrder)

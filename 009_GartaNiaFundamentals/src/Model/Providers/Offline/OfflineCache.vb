@@ -49,7 +49,7 @@ Namespace Model.Providers.Offline
         Private Function InstantiateObject(xml As Xml.XmlDocument) As GartaNiaObject
             ' Expects a root element named object. Its first child element decides which class is
             ' built.
-            Dim currentElement As Xml.XmlElement = TryCast(xml.SelectSingleNode("/object/*"), Xml.XmlElement)
+            Dim currentElement As System.Xml.XmlElement = TryCast(xml.SelectSingleNode("/object/*"), System.Xml.XmlElement)
             If currentElement IsNot Nothing Then
                 Select Case currentElement.Name
                     Case GetType(NumberSeriesYear).Name

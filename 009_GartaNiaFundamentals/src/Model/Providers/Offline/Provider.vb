@@ -1008,7 +1008,7 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
-	Public Overrides ReadOnly Property [Module] As [Module]
+	Public Overrides ReadOnly Property [Module] As Providers.[Module]
 		Get
 			Throw New NotImplementedException
 		End Get

@@ -37,7 +37,7 @@ Namespace Model.Providers.OneDrive
         ''' Rebuilds an item from XML through the model's factory, passing this object's Provider
         ''' along.
         ''' </summary>
-        Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.OneDrive.PublishedToOneDriveItem
+        Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.OneDrive.PublishedToOneDriveItem
             Return Model.OneDrive.PublishedToOneDriveItem.FromXml(Me.Provider, currentElement)
         End Function
 

@@ -18,7 +18,7 @@ Namespace Model.Providers.RecycleBin
       ''' Parsing is delegated to the model type, which receives this provider along with the
       ''' element.
       ''' </summary>
-      Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.RecycleBin.QueueEntry
+      Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.RecycleBin.QueueEntry
          Return Model.RecycleBin.QueueEntry.FromXml(Provider, currentElement)
       End Function
 

@@ -18,7 +18,7 @@ Namespace Model.Providers.RuntimeMFRule
       ''' <summary>
       ''' Parsing is delegated to the model type, which receives this provider.
       ''' </summary>
-      Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.RuntimeMFRule.RuntimeMFRule
+      Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.RuntimeMFRule.RuntimeMFRule
          Return Model.RuntimeMFRule.RuntimeMFRule.FromXml(Provider, currentElement)
       End Function
 

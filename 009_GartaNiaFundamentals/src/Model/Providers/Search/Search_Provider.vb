@@ -13,7 +13,7 @@ Namespace Model.Providers.Search
          MyBase.New(provider)
       End Sub
 
-      Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.Search
+      Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.Search
          Return Model.Search.FromXml(Provider, currentElement)
       End Function
 
@@ -48,7 +48,7 @@ Namespace Model.Providers.Search
          MyBase.New(provider)
       End Sub
 
-      Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.SearchCriteria
+      Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.SearchCriteria
          Return Model.SearchCriteria.FromXml(Provider, currentElement)
       End Function
 
@@ -111,7 +111,7 @@ Namespace Model.Providers.Search
          MyBase.New(provider)
       End Sub
 
-      Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.SearchPreferences
+      Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.SearchPreferences
          Return Model.SearchPreferences.FromXml(Provider, currentElement)
       End Function
 
@@ -148,7 +148,7 @@ Namespace Model.Providers.Search
          MyBase.New(provider)
       End Sub
 
-      Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.SearchResult
+      Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.SearchResult
          Return Model.SearchResult.FromXml(Provider, currentElement)
       End Function
 
@@ -168,7 +168,7 @@ Namespace Model.Providers.Search
          MyBase.New(provider)
       End Sub
 
-      Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.Synonym
+      Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.Synonym
          Return Model.Synonym.FromXml(Provider, currentElement)
       End Function
 

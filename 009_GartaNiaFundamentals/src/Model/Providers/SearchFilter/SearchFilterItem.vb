@@ -9,7 +9,7 @@ Namespace Model.Providers.SearchFilter
          MyBase.New(provider)
       End Sub
 
-      Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.SearchFilter.SearchFilterItem
+      Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.SearchFilter.SearchFilterItem
          Return Model.SearchFilter.SearchFilterItem.FromXml(Provider, currentElement)
       End Function
    End Class

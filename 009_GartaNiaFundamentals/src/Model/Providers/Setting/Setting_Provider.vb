@@ -12,7 +12,7 @@ Namespace Model.Providers.Setting
          MyBase.New(provider)
       End Sub
 
-      Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.Setting.Value
+      Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.Setting.Value
          Return Model.Setting.Value.FromXml(Provider, currentElement)
       End Function
 
@@ -64,7 +64,7 @@ Namespace Model.Providers.Setting
       ''' <summary>
       ''' Parsing is delegated to the model type, which receives this provider.
       ''' </summary>
-      Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.Setting.SettingLog
+      Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.Setting.SettingLog
          Return Model.Setting.SettingLog.FromXml(Provider, currentElement)
       End Function
 

@@ -15,7 +15,7 @@ Namespace Model.Providers.Shortcut
          MyBase.New(provider)
       End Sub
 
-      Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.Shortcut.Shortcut
+      Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.Shortcut.Shortcut
          Return Model.Shortcut.Shortcut.FromXml(Provider, currentElement)
       End Function
 

@@ -12,7 +12,7 @@ Namespace Model.Providers.Signing
          MyBase.New(provider)
       End Sub
 
-      Public Overrides Function FromXml(ByVal currentElement As Xml.XmlElement) As Model.Signing.EnvelopeDocument
+      Public Overrides Function FromXml(ByVal currentElement As System.Xml.XmlElement) As Model.Signing.EnvelopeDocument
          Return Model.Signing.EnvelopeDocument.FromXml(Provider, currentElement)
       End Function
 

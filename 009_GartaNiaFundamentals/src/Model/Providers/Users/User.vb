@@ -42,7 +42,7 @@ Namespace Model.Providers.Users
 		''' Parsing lives in the shared User.FromXml. This provider's Provider is passed along so
 		''' the parsed user is bound to it.
 		''' </summary>
-		Public Overrides Function FromXml(currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.Users.User
+		Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.Users.User
 			Return GartaNia.Fundamentals.Model.Users.User.FromXml(Me.provider, currentElement)
 		End Function
 

@@ -31,7 +31,7 @@ Namespace Model.Providers.Users
 		''' Attribute names must match those written in ToXml exactly, or a round trip silently
 		''' drops the field. userId and managerId are read as integers, the rest as strings.
 		''' </summary>
-		Public Overrides Function FromXml(currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.Users.UserInformation
+		Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.Users.UserInformation
 			Return New GartaNia.Fundamentals.Model.Users.UserInformation(Me.Provider) With {
 			.UserId = Me.GetInteger(currentElement, "userId"),
 			                            .DisplayName = Me.GetString(currentElement, "displayName"),
@@ -51,8 +51,8 @@ Namespace Model.Providers.Users
 		''' The element comes from MyBase.ToXml. It is filled with every attribute before being
 		''' appended to parentElement, and the same element is returned.
 		''' </summary>
-		Public Overrides Function ToXml(item As GartaNia.Fundamentals.Model.Users.UserInformation, parentElement As Xml.XmlElement) As Xml.XmlElement
-			Dim currentElement As Xml.XmlElement = MyBase.ToXml(item, parentElement)
+		Public Overrides Function ToXml(item As GartaNia.Fundamentals.Model.Users.UserInformation, parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+			Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(item, parentElement)
 
 			' Any attribute added here also needs a matching read in FromXml.
 			Me.SetAttribute(currentElement, "userId", item.UserId)

@@ -34,7 +34,7 @@ Namespace Model.Providers.Users
 
 #Region " Methods "
 
-		Public Overrides Function FromXml(currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.Users.UserMobile
+		Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.Users.UserMobile
 			Return GartaNia.Fundamentals.Model.Users.UserMobile.FromXml(Me.provider, currentElement)
 		End Function
 

@@ -18,7 +18,7 @@ Namespace Model.Providers.Web
 
 #Region "Methods"
 
-		Public Overrides Function FromXml(currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.Web.AuthenticatorSession
+		Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.Web.AuthenticatorSession
 			Return GartaNia.Fundamentals.Model.Web.AuthenticatorSession.FromXml(Me.Provider, currentElement)
 		End Function
 

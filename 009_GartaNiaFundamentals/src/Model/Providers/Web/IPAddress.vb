@@ -19,7 +19,7 @@ Namespace Model.Providers.Web
 
 #Region "Methods"
 
-		Public Overrides Function FromXml(currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.Web.IPAddress
+		Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.Web.IPAddress
 			Return GartaNia.Fundamentals.Model.Web.IPAddress.FromXml(Me.provider, currentElement)
 		End Function
 

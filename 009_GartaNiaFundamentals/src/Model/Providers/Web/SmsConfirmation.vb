@@ -17,7 +17,7 @@ Namespace Model.Providers.Web
 
 #Region "Methods"
 
-		Public Overrides Function FromXml(currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.Web.SmsConfirmation
+		Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.Web.SmsConfirmation
 			Return GartaNia.Fundamentals.Model.Web.SmsConfirmation.FromXml(Me.Provider, currentElement)
 		End Function
 

@@ -22,7 +22,7 @@ Namespace Model.Providers.Web
 
 #Region "Methods"
 
-		Public Overrides Function FromXml(currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.Web.WebColorType
+		Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.Web.WebColorType
 			Return GartaNia.Fundamentals.Model.Web.WebColorType.FromXml(Me.provider, currentElement)
 		End Function
 

@@ -21,7 +21,7 @@ Namespace Model.Providers.Web
 
 #Region "Serialization"
 
-		Public Overrides Function FromXml(currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.Web.WebComment
+		Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.Web.WebComment
 			Return GartaNia.Fundamentals.Model.Web.WebComment.FromXml(Me.Provider, currentElement)
 		End Function
 

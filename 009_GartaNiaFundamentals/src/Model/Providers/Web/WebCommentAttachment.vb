@@ -20,7 +20,7 @@ Namespace Model.Providers.Web
 
 #Region "Methods"
 
-		Public Overrides Function FromXml(currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.Web.WebCommentAttachment
+		Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.Web.WebCommentAttachment
 			Return GartaNia.Fundamentals.Model.Web.WebCommentAttachment.FromXml(Me.Provider, currentElement)
 		End Function
 

@@ -19,7 +19,7 @@ Namespace Model.Providers.Web
 
 #Region " Methods "
 
-		Public Overrides Function FromXml(currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.Web.WebEditedDocument
+		Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.Web.WebEditedDocument
 			Return GartaNia.Fundamentals.Model.Web.WebEditedDocument.FromXml(Me.Provider, currentElement)
 		End Function
 

@@ -18,7 +18,7 @@ Namespace Model.Providers.Web
 
 #Region "Methods"
 
-		Public Overrides Function FromXml(currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.Web.WebFile
+		Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.Web.WebFile
 			Return GartaNia.Fundamentals.Model.Web.WebFile.FromXml(Me.Provider, currentElement)
 		End Function
 

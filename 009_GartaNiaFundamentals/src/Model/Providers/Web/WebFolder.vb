@@ -18,7 +18,7 @@ Namespace Model.Providers.Web
 
 #Region "Methods"
 
-		Public Overrides Function FromXml(currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.Web.WebFolder
+		Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.Web.WebFolder
 			Return GartaNia.Fundamentals.Model.Web.WebFolder.FromXml(Me.Provider, currentElement)
 		End Function
 

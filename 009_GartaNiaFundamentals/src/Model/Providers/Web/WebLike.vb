@@ -20,7 +20,7 @@ Namespace Model.Providers.Web
 
 #Region "Methods"
 
-		Public Overrides Function FromXml(currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.Web.WebLike
+		Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.Web.WebLike
 			Return GartaNia.Fundamentals.Model.Web.WebLike.FromXml(Me.Provider, currentElement)
 		End Function
 

@@ -17,7 +17,7 @@ Namespace Model.Providers.Web
 #End Region
 
 #Region "Methods"
-		Public Overrides Function FromXml(currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.Web.WebLogin
+		Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.Web.WebLogin
 			Return GartaNia.Fundamentals.Model.Web.WebLogin.FromXml(Me.Provider, currentElement)
 		End Function
 		''' <summary>

@@ -18,7 +18,7 @@ Namespace Model.Providers.Web
 
 #Region "Methods"
 
-		Public Overrides Function FromXml(currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.Web.WebMenuDesign
+		Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.Web.WebMenuDesign
 			Return GartaNia.Fundamentals.Model.Web.WebMenuDesign.FromXml(Me.Provider, currentElement)
 		End Function
 

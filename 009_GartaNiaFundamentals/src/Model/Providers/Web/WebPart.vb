@@ -19,7 +19,7 @@ Namespace Model.Providers.Web
 
 #Region "Methods"
 
-		Public Overrides Function FromXml(currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.Web.WebPart
+		Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.Web.WebPart
 			Return GartaNia.Fundamentals.Model.Web.WebPart.FromXml(Me.Provider, currentElement)
 		End Function
 

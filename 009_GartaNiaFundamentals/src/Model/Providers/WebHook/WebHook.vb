@@ -20,7 +20,7 @@ Namespace Model.Providers.WebHook
 		#End Region
 
 		#Region "Methods"
-        Public Overrides Function FromXml(currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.WebHook.WebHook
+        Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.WebHook.WebHook
             Return GartaNia.Fundamentals.Model.WebHook.WebHook.FromXml(Me.provider, currentElement)
         End Function
 		Public MustOverride Function Save(webhook As GartaNia.Fundamentals.Model.WebHook.WebHook) As Int32

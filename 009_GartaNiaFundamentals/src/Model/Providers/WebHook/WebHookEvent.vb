@@ -21,7 +21,7 @@ Namespace Model.Providers.WebHook
 
 		#Region "Methods"
 
-        Public Overrides Function FromXml(currentElement As Xml.XmlElement) As GartaNia.Fundamentals.Model.WebHook.WebHookEvent
+        Public Overrides Function FromXml(currentElement As System.Xml.XmlElement) As GartaNia.Fundamentals.Model.WebHook.WebHookEvent
             Return GartaNia.Fundamentals.Model.WebHook.WebHookEvent.FromXml(Me.provider, currentElement)
         End Function
         Public MustOverride Function Save(webhook As GartaNia.Fundamentals.Model.WebHook.WebHookEvent) As Int32

@@ -274,7 +274,7 @@ Namespace Model.Providers.WebService
         Private Function ContentFromXmlString(xml As String) As String
             Dim xmlDoc As New Xml.XmlDocument
             xmlDoc.LoadXml(xml)
-            Dim xmlServerReturnElement As Xml.XmlElement = TryCast(xmlDoc.ChildNodes(0), Xml.XmlElement)
+            Dim xmlServerReturnElement As System.Xml.XmlElement = TryCast(xmlDoc.ChildNodes(0), System.Xml.XmlElement)
             Return xmlServerReturnElement.InnerText
         End Function
         ''' <summary>
@@ -1727,7 +1727,7 @@ Namespace Model.Providers.WebService
         ''' orderBy and sortOrder are sent as numbers, and the remaining flags as they are passed.
         ''' </summary>
         Public Overrides Function LoadDocumentListWebPartDocumentsByParent(parentId As Integer, parentType As NodeType, loadDocumentContent As Boolean,
-                numberOfEntries As Integer, startRowDocumentId As Integer, orderBy As Web.DocumentListWebPartOrderBy, ByRef documentCountFromStartRow As Integer, publishedDocumentsOnly As Boolean, includeFileSubNodesDocuments As Boolean, sortOrder As Web.DocumentListWebPartSortOrder) As GartaNiaObjectList(Of Model.Document)
+                numberOfEntries As Integer, startRowDocumentId As Integer, orderBy As GartaNia.Fundamentals.Model.Web.DocumentListWebPartOrderBy, ByRef documentCountFromStartRow As Integer, publishedDocumentsOnly As Boolean, includeFileSubNodesDocuments As Boolean, sortOrder As GartaNia.Fundamentals.Model.Web.DocumentListWebPartSortOrder) As GartaNiaObjectList(Of Model.Document)
 
             Dim request As New Provider.Request
             request.Parameters.Add("parentId", parentId)

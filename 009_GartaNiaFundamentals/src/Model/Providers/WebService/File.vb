@@ -180,7 +180,7 @@ Public Class File
     End Function
 
 
-    Public Overrides Function LoadNodeById(ByVal id As Integer) As Nodes.File
+    Public Overrides Function LoadNodeById(ByVal id As Integer) As GartaNia.Fundamentals.Model.Nodes.File
         Dim request As New Providers.WebService.Provider.Request()
         request.Parameters.Add("id", id)
         Dim response As Providers.WebService.Provider.Response = WebServiceProvider.Execute(Job.LoadFileNodeById, request)

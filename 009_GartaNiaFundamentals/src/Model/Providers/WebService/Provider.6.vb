@@ -438,7 +438,7 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public Overrides ReadOnly Property [Module] As Model.Module
+        Public Overrides ReadOnly Property [Module] As Providers.[Module]
             Get
                 ' Throws on every read. The brackets are needed because Module is a reserved word
                 ' in Visual Basic.

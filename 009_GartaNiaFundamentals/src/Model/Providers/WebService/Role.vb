@@ -50,7 +50,7 @@ Public Class Role
     ''' <summary>
     ''' Sends the whole role as XML and returns the id the server reports.
     ''' </summary>
-    Public Overrides Function Save(ByVal role As Permission.Role) As Integer
+    Public Overrides Function Save(ByVal role As GartaNia.Fundamentals.Model.Permission.Role) As Integer
         Dim request As New Provider.Request
         request.Parameters.Add("role", role.ToXmlString)
 

@@ -24,7 +24,7 @@ Namespace Model.Providers.WebService
     ''' Returns Nothing for a Nothing element and throws ArgumentException when the tag is not
     ''' "serverinfo". Both attributes are optional.
     ''' </summary>
-    Public Shared Function FromXml(currentElement As Xml.XmlElement) As ServerInfo
+    Public Shared Function FromXml(currentElement As System.Xml.XmlElement) As ServerInfo
       If currentElement Is Nothing Then
         Return Nothing
       End If
@@ -46,7 +46,7 @@ Namespace Model.Providers.WebService
     ''' Writes attributes onto the given element but does not create or rename it. FromXml can read
     ''' the result back only if that element is named "serverinfo".
     ''' </summary>
-    Public Sub ToXml(parentElement As Xml.XmlElement)
+    Public Sub ToXml(parentElement As System.Xml.XmlElement)
       SetAttribute(parentElement, SERVERVERSION_NAME, ServerVersion)
       ' The Long is written as decimal text, which GetLong parses back unchanged; for example,
       ' 1024 becomes "1024".
@@ -58,7 +58,7 @@ Namespace Model.Providers.WebService
     ''' Returns the attribute value even when it is empty. The default is used only when the
     ''' attribute is absent.
     ''' </summary>
-    Protected Shared Function GetString(currentElement As Xml.XmlElement, attributeName As String, defaultValue As String) As String
+    Protected Shared Function GetString(currentElement As System.Xml.XmlElement, attributeName As String, defaultValue As String) As String
       Dim attribute As Xml.XmlAttribute = TryCast(currentElement.Attributes.GetNamedItem(attributeName), Xml.XmlAttribute)
       If attribute IsNot Nothing Then
         Return attribute.Value
@@ -67,7 +67,7 @@ Namespace Model.Providers.WebService
       Return defaultValue
     End Function
 
-    Protected Shared Function GetInteger(currentElement As Xml.XmlElement, attributeName As String, defaultValue As Integer) As Integer
+    Protected Shared Function GetInteger(currentElement As System.Xml.XmlElement, attributeName As String, defaultValue As Integer) As Integer
       Dim result As Integer
       ' An absent attribute parses the default's own text, so the default comes back either way. A
       ' present value that is not numeric or overflows Integer, such as "12a", also yields the
@@ -79,7 +79,7 @@ Namespace Model.Providers.WebService
       Return result
     End Function
 
-    Protected Shared Function GetLong(currentElement As Xml.XmlElement, attributeName As String, defaultValue As Long) As Long
+    Protected Shared Function GetLong(currentElement As System.Xml.XmlElement, attributeName As String, defaultValue As Long) As Long
       ' TryParse sets result to 0 on failure, so this starting value does not survive a failed
       ' parse; the explicit return below is what keeps the default.
       Dim result As Long = defaultValue
@@ -92,7 +92,7 @@ Namespace Model.Providers.WebService
       Return result
     End Function
 
-    Protected Sub SetAttribute(currentElement As Xml.XmlElement, attributeName As String, attributeValue As String)
+    Protected Sub SetAttribute(currentElement As System.Xml.XmlElement, attributeName As String, attributeValue As String)
       ' XmlAttributeCollection.Append replaces an existing attribute of the same name. Calling
       ' ToXml twice on one element therefore overwrites the values instead of duplicating them.
       currentElement.Attributes.Append(currentElement.OwnerDocument.CreateAttribute(attributeName)).Value = attributeValue
@@ -134,12 +134,12 @@ Namespace Model.Providers.WebService
       xml.LoadXml(response.ToString)
       ' The reply must contain an element directly under the root "object" element; the settings
       ' are its children.
-      Dim currentElement As Xml.XmlElement = TryCast(xml.SelectSingleNode("/object/*"), Xml.XmlElement)
+      Dim currentElement As System.Xml.XmlElement = TryCast(xml.SelectSingleNode("/object/*"), System.Xml.XmlElement)
       Dim idx As Integer = 0
 
       ' Every child node must be an XmlElement for this loop's cast. LoadXml drops insignificant
       ' whitespace by default, so indentation does not produce extra nodes.
-      For Each element As Xml.XmlElement In currentElement.ChildNodes
+      For Each element As System.Xml.XmlElement In currentElement.ChildNodes
         Dim obj As Model.Setting.Value = Nothing
         Try
           obj = FromXml(element)

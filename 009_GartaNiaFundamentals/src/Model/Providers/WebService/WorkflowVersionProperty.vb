@@ -22,7 +22,7 @@ Namespace Model.Providers.Webservice
       WebServiceProvider.Execute(Job.WorkflowVersionProperty_Delete, parameters)
     End Sub
 
-    Public Overrides Function LoadByWorkflowVersionId(workflowVersionId As Integer) As GartaNiaObjectList(Of Workflow.WorkflowVersionProperty)
+    Public Overrides Function LoadByWorkflowVersionId(workflowVersionId As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Workflow.WorkflowVersionProperty)
       Dim parameters As New Provider.Request
       parameters.Parameters.Add("workflowVersionId", workflowVersionId)
 
@@ -36,7 +36,7 @@ Namespace Model.Providers.Webservice
       End If
     End Function
 
-    Public Overrides Function Save(workflowVersionProperty As Workflow.WorkflowVersionProperty) As Integer
+    Public Overrides Function Save(workflowVersionProperty As GartaNia.Fundamentals.Model.Workflow.WorkflowVersionProperty) As Integer
       Dim parameters As New Provider.Request
       parameters.Parameters.Add("workflowVersionProperty", workflowVersionProperty.ToXmlString)
 

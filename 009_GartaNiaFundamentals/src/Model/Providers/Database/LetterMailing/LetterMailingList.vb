@@ -371,7 +371,7 @@ Namespace Model.Providers.Database.LetterMailing
         ''' same contacts.
         ''' </summary>
         Public Overrides Sub SetPropertiesForContacts(letterMailingListId As Integer, customdata As String, setPropertiesType As Model.LetterMailing.LetterMailingList.ItemsType,
-                                                      changedParts As GartaNiaDictionary(Of Integer, GartaNiaObjectList(Of Part.Part)))
+                                                      changedParts As GartaNiaDictionary(Of Integer, GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Part.Part)))
             Dim connection As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
             Dim cmd As New SqlClient.SqlCommand("LetterMailingList_SetPropertiesForContacts", connection)
             Try
@@ -399,7 +399,7 @@ Namespace Model.Providers.Database.LetterMailing
         End Sub
 
         Private Sub UpdateParts(letterMailingListId As Integer, setPropertiesType As Model.LetterMailing.LetterMailingList.ItemsType,
-                                changedParts As GartaNiaDictionary(Of Integer, GartaNiaObjectList(Of Part.Part)))
+                                changedParts As GartaNiaDictionary(Of Integer, GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Part.Part)))
             ' An empty or Nothing changedParts skips the reload entirely, so only the custom data
             ' from the stored procedure is changed.
             If changedParts Is Nothing OrElse changedParts.Count = 0 Then Return
@@ -419,7 +419,7 @@ Namespace Model.Providers.Database.LetterMailing
         ''' that field on the contact and adds nothing. For example, with keys {5: [], 7: [a, b]}, a
         ''' contact loses all its parts for fields 5 and 7 and gains copies of a and b.
         ''' </summary>
-        Private Sub UpdateParts(contact As Contact, changedParts As GartaNiaDictionary(Of Integer, GartaNiaObjectList(Of Part.Part)))
+        Private Sub UpdateParts(contact As Contact, changedParts As GartaNiaDictionary(Of Integer, GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Part.Part)))
             'We have to avoid getting partnames etc. so we cannot use the parts from LoadAllPersons and LoadAllCompanies
             For Each part As Part.Part In contact.Parts(False)
                 ' Every part with a matching FormFieldId is deleted, not just the first one. A

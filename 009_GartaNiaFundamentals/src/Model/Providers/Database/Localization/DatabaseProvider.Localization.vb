@@ -594,9 +594,9 @@ Namespace Model.Providers.Database.Localization
             If labelList Is Nothing OrElse Not labelList.Count > 0 Then Exit Sub
 
             Dim _XmlDocument As New Xml.XmlDocument
-            Dim _XmlElementRoot As Xml.XmlElement = _XmlDocument.CreateElement("LabelRoot")
+            Dim _XmlElementRoot As System.Xml.XmlElement = _XmlDocument.CreateElement("LabelRoot")
 
-            Dim _XmlElementLabel As Xml.XmlElement
+            Dim _XmlElementLabel As System.Xml.XmlElement
 
             'create xmldocument for sending to database
             For Each label As Model.Localization.Label In labelList
@@ -692,9 +692,9 @@ Namespace Model.Providers.Database.Localization
 
                 'create xmldocument for sending to database
                 Dim _XmlDocument As New Xml.XmlDocument
-                Dim _XmlElementRoot As Xml.XmlElement = _XmlDocument.CreateElement("LabelItemRoot")
+                Dim _XmlElementRoot As System.Xml.XmlElement = _XmlDocument.CreateElement("LabelItemRoot")
 
-                Dim _XmlElementLabelItem As Xml.XmlElement
+                Dim _XmlElementLabelItem As System.Xml.XmlElement
 
                 For Each _Label As Model.Localization.Label In labelList
 

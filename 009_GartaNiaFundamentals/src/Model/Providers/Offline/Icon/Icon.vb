@@ -65,7 +65,7 @@ Namespace Model.Providers.Offline.Icon
         Private Sub SaveFile(content As String, updateDate As Double)
             Dim doc As New Xml.XmlDocument
             Dim dec As Xml.XmlDeclaration = doc.CreateXmlDeclaration("1.0", "utf-8", String.Empty)
-            Dim root As Xml.XmlElement = doc.CreateElement(ROOT_NODE_NAME)
+            Dim root As System.Xml.XmlElement = doc.CreateElement(ROOT_NODE_NAME)
             root.SetAttribute("LastEdited", updateDate.ToString)
             root.InnerXml = content
 
@@ -79,15 +79,15 @@ Namespace Model.Providers.Offline.Icon
         ''' Returns Nothing when the file is missing, fails to load, or has no gartaniaIcons document
         ''' element. Load errors are swallowed.
         ''' </summary>
-        Private Function GetRootNode() As Xml.XmlElement
-            Dim result As Xml.XmlElement = Nothing
+        Private Function GetRootNode() As System.Xml.XmlElement
+            Dim result As System.Xml.XmlElement = Nothing
 
             Dim path = Me.OfflineStoragePath
             If Functions.File.FileExists(path) Then
                 Try
                     Dim doc = New Xml.XmlDocument
                     doc.Load(path)
-                    result = TryCast(doc.SelectSingleNode(ROOT_NODE_NAME), Xml.XmlElement)
+                    result = TryCast(doc.SelectSingleNode(ROOT_NODE_NAME), System.Xml.XmlElement)
                 Catch
                 End Try
             End If

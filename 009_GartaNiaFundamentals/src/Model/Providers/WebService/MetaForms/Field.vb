@@ -67,7 +67,7 @@ Namespace Model.Providers.WebService.MetaForms
             If response.ServerReturnedNull Then
                 Return Nothing
             End If
-            Dim node As Xml.XmlElement = response.ToXmlElement()
+            Dim node As System.Xml.XmlElement = response.ToXmlElement()
             Return Fundamentals.Model.MetaForms.Field.FromXml(Provider, node)
         End Function
         ''' <summary>
@@ -219,7 +219,7 @@ Namespace Model.Providers.WebService.MetaForms
             If response.ServerReturnedNull Then
                 Return Nothing
             End If
-            Dim node As Xml.XmlElement = response.ToXmlElement()
+            Dim node As System.Xml.XmlElement = response.ToXmlElement()
             Return Fundamentals.Model.MetaForms.Field.FromXml(Provider, node)
         End Function
         Public Overrides Function LoadResponsibleField() As Fundamentals.Model.MetaForms.Field
@@ -230,7 +230,7 @@ Namespace Model.Providers.WebService.MetaForms
             If response.ServerReturnedNull Then
                 Return Nothing
             End If
-            Dim node As Xml.XmlElement = response.ToXmlElement()
+            Dim node As System.Xml.XmlElement = response.ToXmlElement()
             Return Fundamentals.Model.MetaForms.Field.FromXml(Provider, node)
         End Function
         ''' <summary>

@@ -42,7 +42,7 @@ Public Class SQLServerSystemInfo
     ''' sizeAllDocuments is never assigned here, so the caller's variable keeps its prior value.
     ''' Only the returned date comes from the server.
     ''' </summary>
-    Public Overrides Function CalculateSizeAllDocuments(initializerConfigEnum As Configuration.ConfigurationEnum, ByRef sizeAllDocuments As Long) As Date
+    Public Overrides Function CalculateSizeAllDocuments(initializerConfigEnum As GartaNia.Fundamentals.Model.Configuration.ConfigurationEnum, ByRef sizeAllDocuments As Long) As Date
         Dim request As New Provider.Request()
         request.Parameters.Add("initializerConfigEnum", CInt(initializerConfigEnum))
         Dim response As Provider.Response = WebServiceProvider.Execute(Job.CalculateSizeAllDocuments, request)

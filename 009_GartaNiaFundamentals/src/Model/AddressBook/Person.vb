@@ -1,0 +1,128 @@
+Namespace Model.AddressBook
+    ''' <summary>
+    ''' A person in the address book. Contact writes and reads the person's fields in its XML; the
+    ''' primary company and the company relations load from the provider on first use. Written from
+    ''' Contact, the contact providers and their callers.
+    ''' </summary>
+    Public Class Person
+        Inherits Contact
+
+        ''' <summary>
+        ''' Set directly by Contact while reading XML, bypassing the lazy load of PrimaryCompany.
+        ''' </summary>
+        Friend _PrimaryCompany As Company
+        Private _CompanyPersonRelations As GartaNiaObjectList(Of CompanyPersonRelation)
+        Private _PrimaryCompanyRelationName As String
+
+        Public Sub New(ByVal provider As Provider)
+            MyBase.New(provider, Enums.TableId.Person)
+        End Sub
+
+        Public Shared Function Create(ByVal provider As Provider) As Person
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return New Person(provider)
+        End Function
+
+        Public Property FirstName As String
+        Public Property LastName As String
+        Public Property Position As String
+        Public Property CPR As String
+        Public Property CPRAccepted As Boolean
+        Public Property ValidationType As Integer
+        Public Property DigitalValidationType As Integer
+        ''' <summary>
+        ''' True for the primary person of its company.
+        ''' </summary>
+        Public Property IsPrimary As Boolean
+        Public Property PrimaryCompanyId As Integer
+        Public Property CompanyNameStandalone As String
+        Public Property CompanyNameIsLoaded As Boolean
+        Public Property CompanyPrimaryAddressIsLoaded As Boolean
+
+        Private _CompanyName As String
+        Public Property CompanyName As String
+            Get
+                Return _CompanyName
+            End Get
+            Set(ByVal value As String)
+                _CompanyName = value
+                CompanyNameIsLoaded = True
+            End Set
+        End Property
+
+        Private _CompanyPrimaryAddress As String
+        Public Property CompanyPrimaryAddress As String
+            Get
+                Return _CompanyPrimaryAddress
+            End Get
+            Set(ByVal value As String)
+                _CompanyPrimaryAddress = value
+                CompanyPrimaryAddressIsLoaded = True
+            End Set
+        End Property
+
+        Public ReadOnly Property PrimaryCompanyIsLoaded As Boolean
+            Get
+                Return _PrimaryCompany IsNot Nothing
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' The company the person belongs to first, loaded by the person's id on first read.
+        ''' </summary>
+        Public Property PrimaryCompany As Company
+            Get
+                If _PrimaryCompany Is Nothing AndAlso Provider IsNot Nothing AndAlso ContactId > 0 Then
+                    _PrimaryCompany = Provider.Contact.LoadPrimaryCompanyByPersonId(ContactId, False)
+                End If
+                Return _PrimaryCompany
+            End Get
+            Set(ByVal value As Company)
+                _PrimaryCompany = value
+                If value IsNot Nothing Then PrimaryCompanyId = value.ContactId
+            End Set
+        End Property
+
+        Public ReadOnly Property HasPrimaryCompany As Boolean
+            Get
+                Return PrimaryCompany IsNot Nothing AndAlso PrimaryCompany.ContactId > 0
+            End Get
+        End Property
+
+        Public Property CompanyPersonRelations As GartaNiaObjectList(Of CompanyPersonRelation)
+            Get
+                If _CompanyPersonRelations Is Nothing AndAlso Provider IsNot Nothing AndAlso ContactId > 0 Then
+                    _CompanyPersonRelations = Provider.CompanyPersonRelation.LoadCompanyPersonRelationsByPersonId(ContactId)
+                End If
+                Return _CompanyPersonRelations
+            End Get
+            Set(ByVal value As GartaNiaObjectList(Of CompanyPersonRelation))
+                _CompanyPersonRelations = value
+            End Set
+        End Property
+
+        Public Property PrimaryCompanyRelationName As String
+            Get
+                If _PrimaryCompanyRelationName Is Nothing AndAlso Provider IsNot Nothing AndAlso ContactId > 0 Then
+                    _PrimaryCompanyRelationName = Provider.CompanyPersonRelation.GetPrimaryCompanyRelationName(ContactId)
+                End If
+                Return _PrimaryCompanyRelationName
+            End Get
+            Set(ByVal value As String)
+                _PrimaryCompanyRelationName = value
+            End Set
+        End Property
+
+        ''' <summary>
+        ''' The CPR number as ddmmyy-xxxx when it holds ten digits, else as stored.
+        ''' </summary>
+        Public ReadOnly Property FormattedCPR As String
+            Get
+                Dim value As String = If(CPR, String.Empty).Replace("-", "").Trim()
+                If value.Length = 10 Then Return value.Substring(0, 6) & "-" & value.Substring(6)
+                Return CPR
+            End Get
+        End Property
+
+    End Class
+End Namespace

@@ -1,0 +1,111 @@
+' The example that plays Outlook's part for the GartaNia add-in (the host program itself is not
+' rebuilt; this is its plain stand-in). Like the add-in framework when Outlook loads the add-in, it
+' makes the AddinModule and connects it to the Outlook stand-in's Application, loads its ribbons,
+' then makes an e-mail, selects and opens it, asks the ribbon buttons for their properties (which
+' raises PropertyChanging), clicks the buttons named on the command line (by caption or id), sends an
+' e-mail and shuts the add-in down, printing what the add-in did at each step. Messages the add-in
+' posts to itself are handed on between the steps.
+'
+'   xvfb-run -a mono AddinHost.exe ["Save in GartaNia" ...]
+Module Program
+
+    Private ReadOnly ExplorerRibbonId As String = "Microsoft.Outlook.Explorer"
+    Private ReadOnly ReadMailRibbonId As String = "Microsoft.Outlook.Mail.Read"
+
+    Function Main(ByVal args As String()) As Integer
+        Dim outlookApp As New Outlook.ApplicationClass()
+
+        ' The framework makes the module when Outlook loads the add-in by its ProgId.
+        Dim addin As New GartaNia.Client.OutlookComAddIn.AddinModule()
+        Console.WriteLine("Add-in: " & addin.AddinName & " (" & addin.Description & ")")
+
+        addin.Connect(outlookApp, ADXOfficeHostApp.ohaOutlook)
+        Console.WriteLine("AddinInitialize raised; host type " & addin.HostType.ToString())
+        Pump(addin)
+
+        Dim ribbonXml As String = addin.LoadRibbon(ExplorerRibbonId)
+        Console.WriteLine("Ribbon " & ExplorerRibbonId & ": " & If(ribbonXml Is Nothing, 0, ribbonXml.Length) & " characters of ribbon XML")
+        Pump(addin)
+
+        Dim outlookEvents As ADXOutlookAppEvents = FindComponents(Of ADXOutlookAppEvents)(addin).FirstOrDefault()
+
+        ' An e-mail in the inbox, selected in the explorer.
+        Dim mail As Outlook.MailItem = CType(outlookApp.CreateItem(Outlook.OlItemType.olMailItem), Outlook.MailItem)
+        mail.Subject = "Offer for case 2024-117"
+        mail.To = "case.worker@example.org"
+        mail.Body = "Please file the attached offer under the case."
+        mail.Save()
+        Dim explorer As Outlook.Explorer = outlookApp.ActiveExplorer()
+        explorer.Selection.Add(mail)
+        If outlookEvents IsNot Nothing Then outlookEvents.RaiseExplorerSelectionChange(explorer)
+        Console.WriteLine("E-mail """ & mail.Subject & """ selected in the explorer")
+        Pump(addin)
+        PrintButtons(addin, explorer)
+
+        ' The same e-mail opened in an inspector.
+        mail.Display()
+        Dim inspector As Outlook.Inspector = outlookApp.ActiveInspector()
+        If outlookEvents IsNot Nothing Then outlookEvents.RaiseInspectorActivate(inspector, "Inbox")
+        addin.LoadRibbon(ReadMailRibbonId)
+        Console.WriteLine("E-mail opened in an inspector")
+        Pump(addin)
+        PrintButtons(addin, inspector)
+
+        ' The buttons named on the command line, clicked in the inspector (else in the explorer).
+        For Each name As String In args
+            ' Several ribbons may hold a button of that caption; the first one shown enabled is clicked.
+            Dim buttons As List(Of ADXRibbonButton) = FindComponents(Of ADXRibbonButton)(addin).Where(Function(b) b.Caption = name OrElse b.Id = name).ToList()
+            Dim clicked As Boolean = buttons.Any(Function(b) b.PerformClick(inspector) OrElse b.PerformClick(explorer))
+            Console.WriteLine("Click """ & name & """: " & If(buttons.Count = 0, "no such button", If(clicked, "OnClick raised", "the button is hidden or disabled")))
+            Pump(addin)
+            PrintButtons(addin, inspector)
+        Next
+
+        ' A new e-mail sent.
+        Dim reply As Outlook.MailItem = CType(outlookApp.CreateItem(Outlook.OlItemType.olMailItem), Outlook.MailItem)
+        reply.Subject = "RE: " & mail.Subject
+        reply.To = "customer@example.org"
+        If outlookEvents IsNot Nothing Then outlookEvents.RaiseItemSend(reply)
+        reply.Send()
+        Console.WriteLine("E-mail """ & reply.Subject & """ sent")
+        Pump(addin)
+
+        addin.Disconnect()
+        Console.WriteLine("AddinBeginShutdown raised")
+        If outlookEvents IsNot Nothing Then outlookEvents.RaiseQuit()
+        Console.WriteLine("Outlook quit")
+        Return 0
+    End Function
+
+    ''' <summary>The module's components of one kind, as the designer put them in its container.</summary>
+    Private Function FindComponents(Of T)(ByVal addin As ADXAddinModule) As List(Of T)
+        Dim found As New List(Of T)
+        Dim container As IContainer = addin.GetContainer()
+        If container IsNot Nothing Then
+            found.AddRange(container.Components.OfType(Of T)())
+        End If
+        Return found
+    End Function
+
+    ''' <summary>Hands on the messages the add-in posted, letting its forms and timers run a moment.</summary>
+    Private Sub Pump(ByVal addin As ADXAddinModule)
+        For round As Integer = 1 To 10
+            System.Windows.Forms.Application.DoEvents()
+            Dim count As Integer = addin.DispatchMessages()
+            If count > 0 Then Console.WriteLine("  " & count & " message(s) handed to OnSendMessage")
+            Threading.Thread.Sleep(50)
+        Next
+    End Sub
+
+    ''' <summary>Asks every button and menu for Visible, Enabled and Caption in the window, as the ribbon does.</summary>
+    Private Sub PrintButtons(ByVal addin As ADXAddinModule, ByVal window As Object)
+        For Each control As RibbonCommandControlBase In FindComponents(Of RibbonCommandControlBase)(addin)
+            Dim visible As Object = control.QueryProperty(ADXRibbonControlPropertyType.Visible, window)
+            If visible Is Nothing OrElse Not CBool(visible) Then Continue For
+            Dim enabled As Object = control.QueryProperty(ADXRibbonControlPropertyType.Enabled, window)
+            Dim caption As Object = control.QueryProperty(ADXRibbonControlPropertyType.Caption, window)
+            Console.WriteLine("  [" & If(enabled IsNot Nothing AndAlso CBool(enabled), "x", " ") & "] " & CStr(caption))
+        Next
+    End Sub
+
+End Module
