@@ -37,7 +37,6 @@ Namespace DevComponents.DotNetBar
         Public Property BackgroundStyle As New ElementStyle
         Public Property ColorScheme As New ColorScheme
         Public Property ItemSpacing As Integer
-        Public Property ThemeAware As Boolean
 
         Public Overridable Property LayoutOrientation As eOrientation
             Get
@@ -52,29 +51,11 @@ Namespace DevComponents.DotNetBar
         Public Overridable Sub RecalcLayout()
             ItemHost.Fill(Me, _items)
         End Sub
-
-
-        Friend Shared Function FindItem(items As IEnumerable(Of BaseItem), name As String) As BaseItem
-            For Each i In items
-                If i Is Nothing Then Continue For
-                If i.Name = name Then Return i
-                Dim s = FindItem(i.SubItems, name)
-                If s IsNot Nothing Then Return s
-            Next
-            Return Nothing
-        End Function
     End Class
 
     ''' <summary>A tool bar, status bar or dock bar.</summary>
     Public Class Bar
         Inherits ItemControl
-
-        Public Sub New()
-        End Sub
-
-        Public Sub New(text As String)
-            Me.Text = text
-        End Sub
 
         Public Property AutoSyncBarCaption As Boolean
         Public Property BarType As eBarType
@@ -354,7 +335,6 @@ Namespace DevComponents.DotNetBar
         Inherits EventArgs
         Public Property Cancel As Boolean
         Public Property ContextObject As Object
-        Public Property PopupMenu As BaseItem
     End Class
 
     ''' <summary>Event data sent before a pop-up opens.</summary>

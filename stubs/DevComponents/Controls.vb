@@ -1,6 +1,6 @@
-' Stand-in for the single controls of DevComponents.DotNetBar (ButtonX, LabelX, PanelEx, ExpandableSplitter,
-' NavigationPane, the TabControl of the TabStrip family, SuperTooltip, StyleManager, the Office forms and the
-' task dialog), each derived from the nearest WinForms control.
+' Stand-in for the single controls of DevComponents.DotNetBar (ButtonX, LabelX, PanelEx and the styled panels,
+' ExpandableSplitter, Command, StyleManager and the Office forms), each derived from the nearest WinForms
+' control; also DevComponents.DotNetBar.Events and the Metro colour parameters.
 Namespace DevComponents.DotNetBar
 
     ''' <summary>A button; it may toggle, and may drop down its sub items.</summary>
@@ -15,17 +15,22 @@ Namespace DevComponents.DotNetBar
 
         Public Event CheckedChanged As EventHandler
 
-        Public Sub New()
-            AddHandler _popup.SubItems.Changed, Sub(s, e) Return
-        End Sub
-
         Public Property AutoCheckOnClick As Boolean
         Public Property AutoExpandOnClick As Boolean
         Public Property ColorTable As eButtonColor
         Public Property FocusCuesEnabled As Boolean = True
         Public Property Style As eDotNetBarStyle
-        Public Property TextColor As Color = Color.Empty
         Public Property ImagePosition As eImagePosition
+
+        ''' <summary>The colour of the text (Color.Empty keeps the ForeColor).</summary>
+        Public Property TextColor As Color
+            Get
+                Return ForeColor
+            End Get
+            Set(value As Color)
+                If Not value.IsEmpty Then ForeColor = value
+            End Set
+        End Property
         Public Property ShowSubItems As Boolean = True
         Public Property SubItemsExpandWidth As Integer
         Public Property ColorScheme As New ColorScheme
@@ -212,19 +217,6 @@ Namespace DevComponents.DotNetBar
         End Sub
     End Class
 
-    ''' <summary>A task dialog answer button.</summary>
-    Public Enum eTaskDialogResult
-        None
-        Ok
-        Cancel
-        Yes
-        No
-        Retry
-        Close
-        Custom1
-        Custom2
-        Custom3
-    End Enum
 
     ''' <summary>A command that items run when clicked.</summary>
     Public Class Command

@@ -81,9 +81,16 @@ Namespace DevComponents.DotNetBar.Controls
         Public Property BackgroundStyle As New ElementStyle
         Public Property Style As eDotNetBarStyle
         Public Property FocusCuesEnabled As Boolean = True
-        Public Property CheckValue As Object = "N"
-        Public Property CheckValueChecked As Object = "Y"
-        Public Property CheckValueUnchecked As Object = "N"
+
+        ''' <summary>The check as a value: "Y" when checked, "N" when not.</summary>
+        Public Property CheckValue As Object
+            Get
+                Return If(Checked, "Y", "N")
+            End Get
+            Set(value As Object)
+                Checked = value IsNot Nothing AndAlso (value.Equals("Y") OrElse value.Equals(True))
+            End Set
+        End Property
 
         Public Property CheckBoxStyle As eCheckBoxStyle
             Get
@@ -103,7 +110,6 @@ Namespace DevComponents.DotNetBar.Controls
         End Sub
 
         Protected Overrides Sub OnCheckedChanged(e As EventArgs)
-            CheckValue = If(Checked, CheckValueChecked, CheckValueUnchecked)
             If _checkStyle = eCheckBoxStyle.RadioButton AndAlso Checked AndAlso Parent IsNot Nothing Then
                 For Each c In Parent.Controls.OfType(Of CheckBoxX)()
                     If c IsNot Me AndAlso c.CheckBoxStyle = eCheckBoxStyle.RadioButton Then c.Checked = False
@@ -188,7 +194,6 @@ Namespace DevComponents.DotNetBar.Controls
         Inherits ProgressBar
 
         Public Property BackgroundStyle As New ElementStyle
-        Public Property ColorTable As eProgressBarItemColor
         Public Property TextVisible As Boolean
     End Class
 
@@ -202,10 +207,3 @@ Namespace DevComponents.DotNetBar.Controls
 
 End Namespace
 
-Namespace DevComponents.DotNetBar
-    Public Enum eProgressBarItemColor
-        Normal
-        Paused
-        [Error]
-    End Enum
-End Namespace

@@ -4,8 +4,6 @@ Namespace DevComponents.DotNetBar
     Public Enum eBarType
         Toolbar
         StatusBar
-        MenuBar
-        DockWindow
     End Enum
     Public Enum eBorderSide
         None = 0
@@ -66,10 +64,7 @@ Namespace DevComponents.DotNetBar
     End Enum
     Public Enum eDockSide
         None
-        Left
-        Right
         Top
-        Bottom
         Document
     End Enum
     Public Enum eDotNetBarStyle
@@ -95,7 +90,6 @@ Namespace DevComponents.DotNetBar
     Public Enum eHorizontalItemsAlignment
         Left
         Center
-        Right
         Far
     End Enum
     Public Enum eHotTrackingStyle
@@ -108,11 +102,9 @@ Namespace DevComponents.DotNetBar
         Left
         Right
         Top
-        Bottom
     End Enum
     Public Enum eItemAlignment
         Near
-        Center
         Far
     End Enum
     Public Enum eLayoutType
@@ -121,7 +113,6 @@ Namespace DevComponents.DotNetBar
     End Enum
     Public Enum eMenuVisibility
         VisibleAlways
-        VisibleIfRecentlyUsed
     End Enum
     Public Enum eOrientation
         Horizontal
@@ -184,7 +175,6 @@ Namespace DevComponents.DotNetBar
     Public Enum eStyleTextAlignment
         Near
         Center
-        Far
     End Enum
     Public Enum eSuperTabStyle
         Office2007
@@ -196,9 +186,6 @@ Namespace DevComponents.DotNetBar
     End Enum
     Public Enum eTabStripAlignment
         Top
-        Bottom
-        Left
-        Right
     End Enum
     Public Enum eTabStripStyle
         Office2007Document
@@ -226,7 +213,6 @@ Namespace DevComponents.DotNetBar
     End Enum
     Public Enum eWizardTitleImageAlignment
         Left
-        Right
     End Enum
 End Namespace
 
@@ -234,20 +220,17 @@ Namespace DevComponents.DotNetBar.Rendering
     Public Enum eOffice2007ColorScheme
         Blue
         Black
-        Silver
     End Enum
 End Namespace
 
 Namespace DevComponents.AdvTree
     Public Enum eExpandButtonType
         Rectangle
-        Ellipse
         Triangle
     End Enum
     Public Enum eSelectionStyle
         HighlightCells
         FullRowSelect
-        NodeMarker
     End Enum
     Public Enum eTreeAction
         Code
@@ -256,7 +239,6 @@ Namespace DevComponents.AdvTree
     End Enum
     Public Enum eNodeExpandVisibility
         Auto
-        Visible
         Hidden
     End Enum
 End Namespace

@@ -104,8 +104,28 @@ Namespace DevComponents.DotNetBar
         Public ReadOnly Property Shortcuts As New ShortcutsCollection
         Public Property ShowSubItems As Boolean = True
         Public Property CanCustomize As Boolean = True
+        Private _fixedSize As Size
+
         Public Property FixedSize As Size
-        Public Property Expanded As Boolean
+            Get
+                Return _fixedSize
+            End Get
+            Set(value As Size)
+                _fixedSize = value
+                UpdateView()
+            End Set
+        End Property
+        Private _expanded As Boolean
+
+        Public Overridable Property Expanded As Boolean
+            Get
+                Return _expanded
+            End Get
+            Set(value As Boolean)
+                _expanded = value
+            End Set
+        End Property
+
         Public Event ExpandChange As EventHandler
 
         Protected Sub OnExpandChange()
@@ -302,8 +322,13 @@ Namespace DevComponents.DotNetBar
             Return b
         End Function
 
+        ''' <summary>True when a click on the view should pop up the sub items instead of raising Click.</summary>
+        Protected Overridable Function PopsUpOnClick() As Boolean
+            Return SubItems.Count > 0 AndAlso TypeOf Me Is PopupItem AndAlso View IsNot Nothing
+        End Function
+
         Protected Sub ViewClicked(sender As Object, e As EventArgs)
-            If SubItems.Count > 0 AndAlso TypeOf Me Is PopupItem AndAlso View IsNot Nothing Then
+            If PopsUpOnClick() Then
                 DirectCast(Me, PopupItem).Popup(View.PointToScreen(New Point(0, View.Height)))
             Else
                 RaiseClick()
@@ -316,6 +341,14 @@ Namespace DevComponents.DotNetBar
             View.Visible = Visible
             View.Enabled = Enabled
             If TypeOf View Is ButtonBase Then DirectCast(View, ButtonBase).Image = Image
+            ApplyFixedSize()
+        End Sub
+
+        ''' <summary>Gives the view the fixed size set on the item (a zero side keeps the view's own).</summary>
+        Protected Sub ApplyFixedSize()
+            If View Is Nothing OrElse (FixedSize.Width <= 0 AndAlso FixedSize.Height <= 0) Then Return
+            View.AutoSize = False
+            View.Size = New Size(If(FixedSize.Width > 0, FixedSize.Width, View.Width), If(FixedSize.Height > 0, FixedSize.Height, View.Height))
         End Sub
 
         ''' <summary>Builds a menu entry for the item and its sub items.</summary>
@@ -397,14 +430,14 @@ Namespace DevComponents.DotNetBar
                 Next
             End If
             AddHandler _menu.Closed, Sub(sender, e)
-                                         Expanded = False
+                                         MyBase.Expanded = False
                                          If _container IsNot Nothing Then
                                              RaiseEvent PopupContainerUnload(Me, EventArgs.Empty)
                                              _container = Nothing
                                          End If
                                          OnExpandChange()
                                      End Sub
-            Expanded = True
+            MyBase.Expanded = True
             OnExpandChange()
             _menu.Show(location)
         End Sub
@@ -414,8 +447,25 @@ Namespace DevComponents.DotNetBar
         End Sub
 
         Public Sub ClosePopup()
-            If _menu IsNot Nothing Then _menu.Close()
+            Expanded = False
         End Sub
+
+        ''' <summary>True while the pop-up is open; setting it opens or closes the pop-up.</summary>
+        Public Overrides Property Expanded As Boolean
+            Get
+                Return MyBase.Expanded
+            End Get
+            Set(value As Boolean)
+                If value = MyBase.Expanded Then Return
+                If Not value Then
+                    If _menu IsNot Nothing AndAlso _menu.Visible Then _menu.Close() Else MyBase.Expanded = False
+                ElseIf View IsNot Nothing AndAlso View.IsHandleCreated Then
+                    Popup(View.PointToScreen(New Point(0, View.Height)))
+                Else
+                    MyBase.Expanded = True
+                End If
+            End Set
+        End Property
     End Class
 
     ''' <summary>The control a container pop-up shows; the handlers of PopupContainerLoad fill it.</summary>
@@ -440,13 +490,6 @@ Namespace DevComponents.DotNetBar
         End Sub
     End Class
 
-    Public Enum ePopupSide
-        [Default]
-        Left
-        Right
-        Top
-        Bottom
-    End Enum
 
     ''' <summary>A button, menu entry or toggle.</summary>
     Public Class ButtonItem
@@ -558,7 +601,47 @@ Namespace DevComponents.DotNetBar
         Inherits ApplicationButton
 
         Private _icon As Icon
+        Private _backstage As SuperTabControl
+
+        ''' <summary>The backstage shown over the form while the button is expanded.</summary>
         Public Property BackstageTab As SuperTabControl
+            Get
+                Return _backstage
+            End Get
+            Set(value As SuperTabControl)
+                _backstage = value
+                If value IsNot Nothing Then value.Visible = Expanded
+            End Set
+        End Property
+
+        Private _backstageShown As Boolean
+
+        ''' <summary>With a backstage: True while it shows. Without: as for any pop-up item.</summary>
+        Public Overrides Property Expanded As Boolean
+            Get
+                Return If(_backstage Is Nothing, MyBase.Expanded, _backstageShown)
+            End Get
+            Set(value As Boolean)
+                If _backstage Is Nothing Then
+                    MyBase.Expanded = value
+                    Return
+                End If
+                If _backstageShown = value Then Return
+                _backstageShown = value
+                _backstage.Visible = value
+                If value Then _backstage.BringToFront()
+                OnExpandChange()
+            End Set
+        End Property
+
+        Protected Overrides Sub OnClick(e As EventArgs)
+            If _backstage IsNot Nothing Then Expanded = Not Expanded
+            MyBase.OnClick(e)
+        End Sub
+
+        Protected Overrides Function PopsUpOnClick() As Boolean
+            Return _backstage Is Nothing AndAlso MyBase.PopsUpOnClick()
+        End Function
 
         Public Property Icon As Icon
             Get
@@ -630,6 +713,7 @@ Namespace DevComponents.DotNetBar
             Dim f = DirectCast(View, FlowLayoutPanel)
             f.FlowDirection = If(LayoutOrientation = eOrientation.Vertical, FlowDirection.TopDown, FlowDirection.LeftToRight)
             ItemHost.Fill(f, SubItems)
+            ApplyFixedSize()
         End Sub
 
         Friend Overrides Function CreateMenuItem() As ToolStripItem
@@ -709,7 +793,7 @@ Namespace DevComponents.DotNetBar
             End Get
             Set(value As Boolean)
                 If _checked = value Then Return
-                Dim args As New CheckBoxChangeEventArgs(Me, value, eEventSource.Code)
+                Dim args As New CheckBoxChangeEventArgs()
                 _checked = value
                 If View IsNot Nothing Then DirectCast(View, CheckBox).Checked = value
                 RaiseEvent CheckedChanged(Me, args)
@@ -732,13 +816,6 @@ Namespace DevComponents.DotNetBar
     ''' <summary>Event data of a CheckBoxItem change.</summary>
     Public Class CheckBoxChangeEventArgs
         Inherits EventArgs
-        Public Sub New(item As CheckBoxItem, newChecked As Boolean, source As eEventSource)
-            Me.NewChecked = newChecked
-            Me.EventSource = source
-        End Sub
-        Public Property Cancel As Boolean
-        Public ReadOnly Property NewChecked As Boolean
-        Public ReadOnly Property EventSource As eEventSource
     End Class
 
     ''' <summary>A combo box item; its list lives in a real ComboBox.</summary>

@@ -1,4 +1,4 @@
-' Stand-in for the style classes of DevComponents.DotNetBar (ElementStyle, ItemStyle, ColorEx, colour tables).
+' Stand-in for the style classes of DevComponents.DotNetBar (ElementStyle, ItemStyle, ColorEx).
 ' They only keep the values the designers set; nothing is painted from them.
 Namespace DevComponents.DotNetBar
 

@@ -38,7 +38,7 @@ Namespace Functions
         ''' <param name="reportType">The type of the report.</param>
         ''' <param name="provider">The provider used for logging.</param>
         Public Shared Sub ReportRunWriteToLog(reportId As Integer, objectId As Integer, reportType As NodeType, provider As Model.Provider)
-            Log.LogEntry.Log(provider, objectId, Convert.NodeTypeToTableId(reportType, True), provider.UserId, Log.LogEntry.ActionType.Report_Run, String.Empty, reportId.ToString, TreeNodeCollectionType.Include)
+            Log.LogEntry.Log(provider, objectId, Convert.NodeTypeToTableId(reportType, True), provider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.Report_Run, String.Empty, reportId.ToString, TreeNodeCollectionType.Include)
         End Sub
 
     End Class

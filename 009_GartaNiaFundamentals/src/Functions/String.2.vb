@@ -38,7 +38,7 @@ Public Class [String](Of T)
 
         For Each item As Object In genericArray
             ' ActionType values are written as numbers so Split can read them back.
-            If TypeOf item Is LogEntry.ActionType Then
+            If TypeOf item Is GartaNia.Fundamentals.Model.Log.LogEntry.ActionType Then
                 result += CInt(item).ToString() + delimiter
             Else
                 result += item.ToString() + delimiter
@@ -60,12 +60,12 @@ Public Class [String](Of T)
         For index As Integer = 0 To stringList.Length - 1
             If Not String.IsNullOrEmpty(stringList(index)) Then
                 Dim enumValue As T
-                If Not GetType(T).Equals(GetType(LogEntry.ActionType)) Then
+                If Not GetType(T).Equals(GetType(GartaNia.Fundamentals.Model.Log.LogEntry.ActionType)) Then
                     enumValue = DirectCast(Convert.ChangeType(stringList(index), GetType(T)), T)
                 Else
                     ' ActionType is rebuilt from its number because Convert.ChangeType cannot turn
                     ' a string into an enum. Non-numeric text makes CInt throw.
-                    enumValue = DirectCast(Convert.ChangeType(CType(CInt(stringList(index)), LogEntry.ActionType), GetType(T)), T)
+                    enumValue = DirectCast(Convert.ChangeType(CType(CInt(stringList(index)), GartaNia.Fundamentals.Model.Log.LogEntry.ActionType), GetType(T)), T)
                 End If
                 result.Add(enumValue)
             End If

@@ -225,7 +225,7 @@ Namespace Model
 
 #Region " Update states "
 		
-		Private Function FindMetaFormsField(ByVal fieldName As String, ByVal allMetaFormsFields As GartaNiaObjectList(Of Field)) As Field
+		Private Function FindMetaFormsField(ByVal fieldName As String, ByVal allMetaFormsFields As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field)) As GartaNia.Fundamentals.Model.MetaForms.Field
 			For Each field As Field In allMetaFormsFields
 				' Only the stored name is lower-cased, so the caller must pass fieldName in lower
 				' case or nothing will match.

@@ -310,7 +310,7 @@ Namespace Model
         ''' The PDF output tab ID of the submitted PDF output tab if it could be saved; otherwise, returns 0 (no exception is thrown to
         ''' indicate failure).
         ''' </returns>
-        Public Shared Function Save(provider As Provider, composePdfOutputTab As ComposePdfOutputTab) As Integer
+        Public Shared Shadows Function Save(provider As Provider, composePdfOutputTab As ComposePdfOutputTab) As Integer
             If provider Is Nothing Then
                 Throw New ArgumentNullException(NameOf(provider))
             End If
@@ -344,7 +344,7 @@ Namespace Model
         ''' An instance of the <see cref="Provider"/> class used to provide access to the GartaNia database.
         ''' </param>
         ''' <param name="composePdfOutputTabId">The PDF output tab ID to mark for deletion.</param>
-        Public Shared Sub Delete(provider As Provider, composePdfOutputTabId As Integer)
+        Public Shared Shadows Sub Delete(provider As Provider, composePdfOutputTabId As Integer)
             provider.ComposePdfOutputTab.Delete(composePdfOutputTabId)
         End Sub
 

@@ -477,7 +477,7 @@ Partial Public Class Document
 
 
     Public Property DeletedRefNodeId As Integer
-    Public Property DeletedRefNodeType As NodeType
+    Public Property DeletedRefNodeType As GartaNia.Fundamentals.Enums.NodeType
 
     Public Property EntryId As String
         Get
@@ -541,7 +541,7 @@ Partial Public Class Document
     ''' This uses a throwaway document because SupportMerge depends on Type and ParentType through
     ''' IsLetterMergeSource, not only on the extension.
     ''' </summary>
-    Public Shared Function IsSupportMerge(provider As Provider, type As DocumentType, parentType As NodeType, extension As String) As Boolean
+    Public Shared Function IsSupportMerge(provider As Provider, type As DocumentType, parentType As GartaNia.Fundamentals.Enums.NodeType, extension As String) As Boolean
 
         If provider Is Nothing Then Throw New NullReferenceException("provider")
         Dim newDocument As Document = Document.Create(provider)
@@ -701,7 +701,7 @@ Partial Public Class Document
     ''' <summary>
     ''' This builds a throwaway document so the same rules as the instance method apply.
     ''' </summary>
-    Public Shared Function IsDocumentMailList(provider As Provider, fileId As Integer, parentType As NodeType, MailListId As Integer) As Boolean
+    Public Shared Function IsDocumentMailList(provider As Provider, fileId As Integer, parentType As GartaNia.Fundamentals.Enums.NodeType, MailListId As Integer) As Boolean
         If provider Is Nothing Then Throw New NullReferenceException("provider")
         Dim newDocument As Document = Document.Create(provider)
         newDocument.FileId = fileId

@@ -5,7 +5,7 @@ Namespace Model
     Inherits GartaNiaObject
 
 #Region " XmlSerializable "
-    Public Shared Function FromXml(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal currentElement As System.Xml.XmlElement) As Document
+    Public Shared Shadows Function FromXml(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal currentElement As System.Xml.XmlElement) As Document
       ' The expected tag is the class name taken from GetType, so renaming the class changes which
       ' XML elements are accepted. Any other tag throws ArgumentException before anything is read.
       If currentElement.Name <> GetType(Document).Name Then

@@ -77,10 +77,10 @@ Namespace Model
                 ' NewMajorVersion a major one. Custom, and any other value, leaves the log action
                 ' as None.
                 Dim versionAction As Enums.ActionType = Document.GetVersionActionFromDocumentType(createType)
-                Dim logAction As Log.LogEntry.ActionType = Log.LogEntry.ActionType.None
+                Dim logAction As GartaNia.Fundamentals.Model.Log.LogEntry.ActionType = GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.None
                 Select Case versionAction
-                    Case Enums.ActionType.NewVersion : logAction = Log.LogEntry.ActionType.CheckInMinorVersion
-                    Case Enums.ActionType.NewMajorVersion : logAction = Log.LogEntry.ActionType.CheckInMajorVersion
+                    Case Enums.ActionType.NewVersion : logAction = GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.CheckInMinorVersion
+                    Case Enums.ActionType.NewMajorVersion : logAction = GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.CheckInMajorVersion
                 End Select
 
 
@@ -97,7 +97,7 @@ Namespace Model
 
                 Dim path As String = String.Empty
                 Dim xml As String = ""
-                provider.Document.CheckIn(documentVersion, document.Id, documentVersion.Description, versionAction, False, cultureName, versionLogAction, False, -1, Log.LogEntry.ActionType.None, False, document.PathToThumbnail, False, #12:00:00 PM#, Date.Now, False, 0, newUserPath, path, "", False, xml)
+                provider.Document.CheckIn(documentVersion, document.Id, documentVersion.Description, versionAction, False, cultureName, versionLogAction, False, -1, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.None, False, document.PathToThumbnail, False, #12:00:00 PM#, Date.Now, False, 0, newUserPath, path, "", False, xml)
 
                 ' Reset after check-in. The log entry below reads LatestVersion and must get the
                 ' version just checked in, not one held from before.
@@ -241,20 +241,20 @@ Namespace Model
             If actionType = Enums.ActionType.NewMajorVersion AndAlso document.Published > SqlTypes.SqlDateTime.MinValue.Value Then
                 Dim path As String = String.Empty
                 Dim xml As String = ""
-                provider.Document.CheckIn(documentVersion, document.Id, documentVersion.Description, actionType, False, Globalization.CultureInfo.CurrentCulture.Name, Enums.DocumentVersionLogAction.Undefined, False, -1, Log.LogEntry.ActionType.None, False, document.PathToThumbnail, False, #12:00:00 PM#, document.Published_LocalTime, False, 0, provider.CurrentUser.RealHomeDirectory, path, "", False, xml)
+                provider.Document.CheckIn(documentVersion, document.Id, documentVersion.Description, actionType, False, Globalization.CultureInfo.CurrentCulture.Name, Enums.DocumentVersionLogAction.Undefined, False, -1, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.None, False, document.PathToThumbnail, False, #12:00:00 PM#, document.Published_LocalTime, False, 0, provider.CurrentUser.RealHomeDirectory, path, "", False, xml)
 
                 ' Compares the version held before check-in with the latest one after it. A
                 ' rollback is logged as RollBackVersion and everything else as a major check-in.
                 Dim nextVersion = DocumentVersion.LoadLatest(provider, document.Id)
                 If document.LatestVersion IsNot Nothing AndAlso nextVersion IsNot Nothing Then
                     If versionLogAction = Enums.DocumentVersionLogAction.Document_RollBack_Version_Down Then
-                        Log.LogEntry.Log(provider, document.Id, document.TableIdForLogging, provider.CurrentUser.UserId, Log.LogEntry.ActionType.RollBackVersion, "", Log.LogEntry.GetLogEntryDataString("Documents Versions", document.LatestVersion.ToString(), nextVersion.ToString()), 0)
+                        Log.LogEntry.Log(provider, document.Id, document.TableIdForLogging, provider.CurrentUser.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.RollBackVersion, "", Log.LogEntry.GetLogEntryDataString("Documents Versions", document.LatestVersion.ToString(), nextVersion.ToString()), 0)
                     Else
-                        Log.LogEntry.Log(provider, document.Id, document.TableIdForLogging, provider.CurrentUser.UserId, Log.LogEntry.ActionType.CheckInMajorVersion, "", Log.LogEntry.GetLogEntryDataString("Documents Versions", document.LatestVersion.ToString(), nextVersion.ToString()), 0)
+                        Log.LogEntry.Log(provider, document.Id, document.TableIdForLogging, provider.CurrentUser.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.CheckInMajorVersion, "", Log.LogEntry.GetLogEntryDataString("Documents Versions", document.LatestVersion.ToString(), nextVersion.ToString()), 0)
                     End If
                 End If
             Else
-                Dim actionTypeNew As Log.LogEntry.ActionType = Log.LogEntry.ActionType.None
+                Dim actionTypeNew As GartaNia.Fundamentals.Model.Log.LogEntry.ActionType = GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.None
                 ' For a template change, the version numbers are set here. For example, the latest
                 ' version 2.0 is logged as a major check-in and 2.3 as a minor one, and both keep
                 ' their numbers on the new version.
@@ -262,9 +262,9 @@ Namespace Model
                     Select Case actionType
                         Case Enums.ActionType.CheckInMajorVersion
                             If document.LatestVersion.MinorVersion = 0 Then
-                                actionTypeNew = Log.LogEntry.ActionType.CheckInMajorVersion
+                                actionTypeNew = GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.CheckInMajorVersion
                             Else
-                                actionTypeNew = Log.LogEntry.ActionType.CheckInMinorVersion
+                                actionTypeNew = GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.CheckInMinorVersion
                             End If
                             documentVersion.MajorVersion = document.LatestVersion.MajorVersion
                             documentVersion.MinorVersion = document.LatestVersion.MinorVersion

@@ -151,11 +151,11 @@ Namespace Model
                 provider.Document.UpdateAllMarkedInLIst(documentIds)
             End If
         End Sub
-        Public Sub CustomDataObjectSave() Implements ICustomData.Save
+        Public Sub CustomDataObjectSave()
 
             Save(False, False, False, False, False, False, True, True)
         End Sub
-        Public Sub CustomDataObjectSaveByUserId(ByVal userId As Integer) Implements ICustomData.SaveByUserId
+        Public Sub CustomDataObjectSaveByUserId(ByVal userId As Integer)
 
             ' Same flags as CustomDataObjectSave, plus parts not copied to the parent file and the
             ' save made for the given user id.

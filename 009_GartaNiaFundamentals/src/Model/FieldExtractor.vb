@@ -67,11 +67,11 @@ Namespace Model
 
         Protected Property File As File
 
-        Protected Property Contact As Contact
+        Protected Property Contact As GartaNia.Fundamentals.Model.AddressBook.Contact
 
         Protected Property Task As TaskNotification
 
-        Protected Property WFForm As FormData
+        Protected Property WFForm As GartaNia.Fundamentals.Model.WFForm.FormData
 
         Protected Property User As User
 
@@ -344,7 +344,7 @@ Namespace Model
         ''' For a contact with a cache. The design is the contact type's person or company design.
         ''' For other tables, or when there is no contact type, DesignId stays 0.
         ''' </summary>
-        Public Sub New(provider As Provider, contact As Contact, showDisplayValue As Boolean, fieldExtractorCache As FieldExtractorCache)
+        Public Sub New(provider As Provider, contact As GartaNia.Fundamentals.Model.AddressBook.Contact, showDisplayValue As Boolean, fieldExtractorCache As FieldExtractorCache)
             Me.Provider = provider
             Me.Contact = contact
             _Parts = contact.PartList
@@ -1465,7 +1465,7 @@ exit_point:
         ''' Builds a one-off extractor with no provider and no cache and with SkipMinDates on, then
         ''' returns the value of one built-in field.
         ''' </summary>
-        Public Shared Function GetSystemFieldValue(contact As Contact, showDisplayValue As Boolean, enumItem As GartaniaBuiltInField) As String
+        Public Shared Function GetSystemFieldValue(contact As GartaNia.Fundamentals.Model.AddressBook.Contact, showDisplayValue As Boolean, enumItem As GartaniaBuiltInField) As String
             Return New FieldExtractor(Nothing, contact, showDisplayValue, Nothing) With {
                 .SkipMinDates = True
             }.GetSystemFieldValue(enumItem)

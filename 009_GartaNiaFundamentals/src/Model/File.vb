@@ -45,7 +45,7 @@ Namespace Model
                 Return Id = 0
             End Get
         End Property
-        Public Property RefNodeId As Integer Implements Interfaces.IObjectWithPermissions.RefNodeId
+        Public Property RefNodeId As Integer
             Get
                 Return _RefNodeId
             End Get
@@ -61,7 +61,7 @@ Namespace Model
                 _Rank = value
             End Set
         End Property
-        Public Property Id As Integer Implements Interfaces.IObjectWithPermissions.ObjectId
+        Public Property Id As Integer
             Get
                 Return _Id
             End Get
@@ -214,7 +214,7 @@ Namespace Model
         ''' Unspecified is treated as UTC by ToLocalTime and as local time by ToUniversalTime. For
         ''' example, at UTC+2, setting 14:00 here stores 12:00 in Created.
         ''' </summary>
-        Public Property Created_LocalTime As Date Implements Interfaces.IObjectWithPermissions.Created_LocalTime
+        Public Property Created_LocalTime As Date
             Get
                 Return Created.ToLocalTime
             End Get
@@ -399,7 +399,7 @@ Namespace Model
         ''' Always asks Parts to load, so the first read on a saved file whose parts were not loaded
         ''' goes to the provider.
         ''' </summary>
-        Public Property PartList As GartaNiaObjectList(Of Part.Part) Implements Interfaces.IObjectWithParts.Parts
+        Public Property PartList As GartaNiaObjectList(Of Part.Part)
             Get
                 Return Parts(True)
             End Get
@@ -439,7 +439,7 @@ Namespace Model
                 _CreatedBy = value
             End Set
         End Property
-        Public Property LastEditedBy As GartaNia.Fundamentals.Model.Users.UserInformation Implements Interfaces.Designer.IEditableObject.LastEditedBy
+        Public Property LastEditedBy As GartaNia.Fundamentals.Model.Users.UserInformation
             Get
                 Return _LastEditBy
             End Get
@@ -454,7 +454,7 @@ Namespace Model
         ''' _FileType, so FileType keeps returning the earlier type; assign FileType to change both
         ''' together.
         ''' </summary>
-        Public Property FileType As FileType Implements Interfaces.Designer.IEditableObject.FileType
+        Public Property FileType As FileType
             Get
                 If _FileType Is Nothing Then
                     _FileType = Provider.FileType.LoadById(_TypeId)
@@ -477,7 +477,7 @@ Namespace Model
         ''' submitted number through ValidateNumber instead.
         ''' </summary>
         Public Const NumberMaxLength As Integer = 30
-        Public Property Number As String Implements Interfaces.Designer.IEditableObject.Number
+        Public Property Number As String
             Get
                 Return _Number
             End Get
@@ -844,7 +844,7 @@ Namespace Model
         ''' <summary>
         ''' A file is never the general archive.
         ''' </summary>
-        Public ReadOnly Property IsGeneralArchive As Boolean Implements Interfaces.IObjectWithPermissions.IsGeneralArchive
+        Public ReadOnly Property IsGeneralArchive As Boolean
             Get
                 Return False
             End Get
@@ -1985,7 +1985,7 @@ Namespace Model
         Public Overrides Sub Reload()
 
         End Sub
-        Public Function GetPrimaryKey() As Integer Implements Interfaces.IEditable.GetPrimaryKey
+        Public Function GetPrimaryKey() As Integer Implements Interfaces.Designer.IEditableObject.GetPrimaryKey
             Return _Id
         End Function
         Public Function ObjectIsCreated() As Boolean
@@ -2078,7 +2078,7 @@ Namespace Model
         ''' <param name="fileId"></param>
         ''' <returns></returns>
         ''' <remarks></remarks>
-        Public Overloads Shared Function Delete(provider As GartaNia.Fundamentals.Model.Provider, ByVal fileId As Integer, Optional logActionType As Log.LogEntry.ActionType = Log.LogEntry.ActionType.Delete) As Boolean
+        Public Overloads Shared Function Delete(provider As GartaNia.Fundamentals.Model.Provider, ByVal fileId As Integer, Optional logActionType As GartaNia.Fundamentals.Model.Log.LogEntry.ActionType = GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.Delete) As Boolean
 
             If provider Is Nothing Then
                 Throw New ArgumentNullException("provider")
@@ -3575,7 +3575,7 @@ Namespace Model
         ''' 3. ПОЛЬЗОВАТЕЛЬ=Ответственный(Файл)
         ''' Только для пользователя, который работает в системе
         ''' </summary>
-        Public Function IsResponsible(ByVal userId As Integer) As Boolean Implements Interfaces.IObjectWithPermissions.IsResponsible
+        Public Function IsResponsible(ByVal userId As Integer) As Boolean
             ' Loads parts through PartList if needed. FieldName is compared case-sensitively with
             ' "Responsible", unlike GetParts. The part must also point at the personnel table and
             ' belong to the file table.

@@ -375,7 +375,7 @@ Namespace Model
             Me.Provider.FileFolder.Move(Me.Id, moveToId, moveToNodeType, offlineState, String.Empty)
         End Sub
 
-        Public Overrides Sub Reload() Implements Interfaces.Designer.IEditableObject.Reload
+        Public Overrides Sub Reload()
         End Sub
         Public Function Save(Optional overrideCreated As Boolean = False,
                              Optional overrideLastEdited As Boolean = False,

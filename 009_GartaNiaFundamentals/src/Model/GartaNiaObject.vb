@@ -53,7 +53,7 @@ Namespace Model
         ''' <summary>
         ''' The base returns Nothing; types that map to a tree node override it.
         ''' </summary>
-        Public Overridable Function ToNodeBase() As NodeBase
+        Public Overridable Function ToNodeBase() As Nodes.NodeBase
         End Function
 
 #End Region

@@ -41,7 +41,7 @@ Public Class OUFolder
 
 #Region " INTERFACE IEditableObject "
 
-    Public Property LastEdited As Date Implements IEditableObject.LastEdited
+    Public Property LastEdited As Date
     ''' <summary>
     ''' Local-time view of LastEdited, with the same UTC rule as Created_LocalTime.
     ''' </summary>
@@ -53,9 +53,9 @@ Public Class OUFolder
             Me.LastEdited = value.ToUniversalTime
         End Set
     End Property
-    Public Property LastEditedBy As Integer Implements IEditableObject.LastEditedBy
+    Public Property LastEditedBy As Integer
     Public Const LastEditedBy_NameMaxLength As Integer = 50
-    Public Property LastEditedBy_Name As String Implements IEditableObject.LastEditedBy_Name
+    Public Property LastEditedBy_Name As String
     Public Property LastEditedBy_DisplayName As String
 #End Region
 
@@ -165,7 +165,7 @@ Public Class OUFolder
     ''' Keeps the id the provider returns, so a new folder gets its id here and then reports
     ''' IsNewObject as false.
     ''' </summary>
-    Public Overloads Function Save(Optional ByVal callerSource As CallerSource = CallerSource.General) As Integer Implements IEditableObject.Save
+    Public Overloads Function Save(Optional ByVal callerSource As CallerSource = CallerSource.General) As Integer
         Me.OUFolderId = Me.Provider.OUFolder.Save(Me, callerSource)
         Return Me.OUFolderId
     End Function

@@ -850,7 +850,7 @@ Public Class OrganizationalUnit : Inherits GartaNiaObject : Implements IEditable
     ''' <summary>
     ''' Decides if the Organizational Unit already in the DB or or not.
     ''' </summary>
-    Public Function ObjectIsCreated() As Boolean Implements IObjectWithPermissions.ObjectIsCreated
+    Public Function ObjectIsCreated() As Boolean Implements IEditableObject.ObjectIsCreated
         Return OrganizationalUnitId <> 0
     End Function
 

@@ -42,7 +42,7 @@ Public Class SearchCriteria
     ''' One backing field serves both preference properties. Setting either one replaces the other,
     ''' and the getter of the type that was not stored returns Nothing.
     ''' </summary>
-    Private _UserPreference As UserPreferences
+    Private _UserPreference As GartaNia.Fundamentals.Model.Preferences.UserPreferences
 
     Public Property SearchPreference As SearchUserPreferences
         Get

@@ -483,7 +483,7 @@ Namespace Objects
       End Set
     End Property
 
-    Public ReadOnly Property Image As GartaNia.Fundamentals.Enums.Images Implements IEditableObject.Image
+    Public ReadOnly Property Image As GartaNia.Fundamentals.Enums.Images
       Get
         ' Extension is lowercased first, so ".DOCX" and ".docx" give the same image; a Nothing
         ' extension throws here.
@@ -495,7 +495,7 @@ Namespace Objects
     ''' Keep this list in step with MergeType: every extension returning True here maps to
     ''' Office2003 or Office2007 there. Matching ignores case and needs the leading dot.
     ''' </summary>
-    Public ReadOnly Property SupportMerge As Boolean Implements IEditableObject.SupportMerge
+    Public ReadOnly Property SupportMerge As Boolean
       Get
         Select Case Extension.ToLower
           Case ".doc", ".docx", ".docm", ".xls", ".xlsx", ".xlsm", ".ppt", ".pptx", ".pptm"

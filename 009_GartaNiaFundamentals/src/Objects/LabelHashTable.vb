@@ -34,7 +34,7 @@ Partial Public Class LabelHashTable
 
 #Region "ILabel implementation"
 
-	Public Property Language() As Languages Implements ILabel.Language
+	Public Property Language() As Languages
 		Get
 			Return _Language
 		End Get

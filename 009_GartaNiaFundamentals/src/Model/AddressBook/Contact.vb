@@ -1829,7 +1829,7 @@ Namespace Model.AddressBook
         ''' passed through unchanged.
         ''' </summary>
         Public Overloads Function Save(ByVal discardAnotherUserChanges As Boolean, ByVal saveAllProperties As Boolean, ByRef feedBackMessages As String, _
-          Optional ByVal userId As Integer = Int32.MinValue, Optional ByVal callerSource As Enums.CallerSource = Enums.CallerSource.General) As Integer Implements IEditableObject.Save
+          Optional ByVal userId As Integer = Int32.MinValue, Optional ByVal callerSource As Enums.CallerSource = Enums.CallerSource.General) As Integer
             Dim newFirstLetter As String = String.Empty
             Dim newLogEntryId As Integer
             Dim newLogEntryDataId As Integer
@@ -1851,7 +1851,7 @@ Namespace Model.AddressBook
         ''' </summary>
         Public Overloads Function Save(Optional ByVal discardAnotherUserChanges As Boolean = False,
                                        Optional ByVal saveAllProperties As Boolean = True,
-                                       Optional ByVal userId As Integer = Int32.MinValue) As Integer Implements IEditableObject.Save
+                                       Optional ByVal userId As Integer = Int32.MinValue) As Integer
             Dim newFirstLetter As String = String.Empty
             Dim feedbackMessage As String = String.Empty
             Dim newLogEntryId As Integer
@@ -2816,7 +2816,7 @@ Namespace Model.AddressBook
         ''' Maps a general function to the address-book right that governs it. Native AB functions
         ''' map to themselves.
         ''' </summary>
-        Private Shared Function GetABFunction(ByVal generalFunction As [Function]) As [Function]
+        Private Shared Function GetABFunction(ByVal generalFunction As GartaNia.Fundamentals.Enums.Function) As GartaNia.Fundamentals.Enums.Function
             Select Case generalFunction
                 Case [Function].AddressBook_Create
                     Return [Function].AB_ModifyContacts
@@ -2843,7 +2843,7 @@ Namespace Model.AddressBook
         ''' Functions listed here are always allowed in module-role mode, without consulting the
         ''' general permissions.
         ''' </summary>
-        Private Shared Function NeedCheckFunctionInModulePermissions(ByVal generalFunction As [Function]) As Boolean
+        Private Shared Function NeedCheckFunctionInModulePermissions(ByVal generalFunction As GartaNia.Fundamentals.Enums.Function) As Boolean
             Select Case generalFunction
                 Case [Function].AddressBook_ZipCodeMaintain, [Function].AddressBook_ZipCodeCreateOnTheFly, [Function].AddressBook_ContactPositionMaintenance, [Function].AddressBook_ManageABSetup, [Function].AB_ViewContactsProperties
                     Return False
@@ -2857,7 +2857,7 @@ Namespace Model.AddressBook
         ''' Nothing generalPermission denies every function that
         ''' NeedCheckFunctionInModulePermissions says must be checked.
         ''' </summary>
-        Shared Function HasABPermission(ByVal aBPermission As Permission.PermissionHashTable, ByVal generalPermission As Permission.PermissionHashTable, ByVal generalFunction As [Function]) As Boolean
+        Shared Function HasABPermission(ByVal aBPermission As Permission.PermissionHashTable, ByVal generalPermission As Permission.PermissionHashTable, ByVal generalFunction As GartaNia.Fundamentals.Enums.Function) As Boolean
             If ArePermissionsAllowed() Then
                 If aBPermission Is Nothing Then
                     Return False
@@ -3308,11 +3308,11 @@ Namespace Model.AddressBook
             End Get
         End Property
 
-        Function GetPrimaryKey() As Integer Implements ICustomData.GetPrimaryKey
+        Function GetPrimaryKey() As Integer Implements IEditableObject.GetPrimaryKey
             Return Me._ContactId
         End Function
 
-        Function ObjectIsCreated() As Boolean Implements ICustomData.ObjectIsCreated
+        Function ObjectIsCreated() As Boolean Implements IEditableObject.ObjectIsCreated
             ' Mirrors IsNewObject: only id 0 counts as not created.
             Return Me._ContactId <> 0
         End Function

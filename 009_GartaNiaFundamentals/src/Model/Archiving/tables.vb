@@ -577,7 +577,7 @@ Namespace Model.Archiving
 		Private _ParentTypeId As Integer
 
 		'attributes with meta fields
-		Private Shared _CustomFieldSharedList As GartaNiaObjectList(Of Field)
+		Private Shared _CustomFieldSharedList As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field)
 
 #End Region
 #Region " Constructor "
@@ -884,13 +884,13 @@ Namespace Model.Archiving
 		''' <summary>
 		'''return list of custom columns (MetaField)
 		''' </summary>
-		Public Shared Property CustomFieldSharedList() As GartaNiaObjectList(Of Field)
+		Public Shared Property CustomFieldSharedList() As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field)
 			Get
 				' This list is shared by all File instances, so assigning it replaces the custom
 				' fields used for every later file export.
 				Return _CustomFieldSharedList
 			End Get
-			Set(ByVal Value As GartaNiaObjectList(Of Field))
+			Set(ByVal Value As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field))
 				_CustomFieldSharedList = Value
 			End Set
 		End Property

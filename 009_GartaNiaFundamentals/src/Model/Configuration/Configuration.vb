@@ -176,7 +176,7 @@ Namespace Model.Configuration
         ''' <param name="provider">An instance of the <see cref="Provider"/> class used to provide access to the GartaNia database.</param>
         ''' <param name="configuration">The configuration to be saved</param>
         ''' <returns>The new ID</returns>
-        Public Shared Function Save(provider As Provider, configuration As Configuration) As Integer
+        Public Shared Shadows Function Save(provider As Provider, configuration As Configuration) As Integer
 
             ' The same rule as the instance Save applies: PackXml runs before the provider stores
             ' the Xml.

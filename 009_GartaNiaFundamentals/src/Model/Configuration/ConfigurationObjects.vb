@@ -855,7 +855,7 @@ Namespace Model.Configuration
 
 
         Private _Sleep As Integer = 10
-        <ComponentModel.Category("Properties")> Public Property Sleep As Integer Implements Fundamentals.ISleep.Sleep
+        <ComponentModel.Category("Properties")> Public Property Sleep As Integer Implements Model.Configuration.ISleep.Sleep
             Get
                 Return _Sleep
             End Get
@@ -866,7 +866,7 @@ Namespace Model.Configuration
 
 
         Private _ServicePriority As Integer = 3
-        <ComponentModel.Category("Properties")> Public Property ServicePriority As Integer Implements Fundamentals.IServicePriority.ServicePriority
+        <ComponentModel.Category("Properties")> Public Property ServicePriority As Integer Implements Model.Configuration.IServicePriority.ServicePriority
             Get
                 Return _ServicePriority
             End Get

@@ -41,7 +41,7 @@ Namespace Model.Configuration
 
     Private _ClearLogAtSizeMb As Int32 = 5
     <Category("Properties")>
-    Public Property ClearLogAtSizeMb As Int32 Implements ISleep.ClearLogAtSizeMb
+    Public Property ClearLogAtSizeMb As Int32
       Get
         Return _ClearLogAtSizeMb
       End Get

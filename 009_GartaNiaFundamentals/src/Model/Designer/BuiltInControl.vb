@@ -89,7 +89,7 @@ Public Class BuiltInControl
 
   Public Event UpdateNeeded()
 
-  Public Sub Update() Implements Interfaces.IXamlPartsPickers.Update
+  Public Sub Update()
 
     RaiseEvent UpdateNeeded()
 

@@ -186,12 +186,12 @@ Namespace Model.Designer
             End Set
         End Property
 
-        Private _SearchableGroupsWithChildren As GartaNiaObjectList(Of Group)
+        Private _SearchableGroupsWithChildren As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Users.Group)
         ''' <summary>
         ''' The result is cached until SearchableGroups is assigned or refilled from empty. Adding
         ''' to the returned list in place does not clear this cache.
         ''' </summary>
-        Public ReadOnly Property SearchableGroupsWithChildren As GartaNiaObjectList(Of Group)
+        Public ReadOnly Property SearchableGroupsWithChildren As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Users.Group)
             Get
                 If _SearchableGroupsWithChildren Is Nothing Then
                     ' Only the first entry is checked. If it is VALUE_ALL, an empty list is
@@ -240,7 +240,7 @@ Namespace Model.Designer
 
             Public Property Id As Integer = Nothing
             Public Property Name As String = String.Empty
-            Public Property IsLocalGroup As Group.GroupTypes = 0
+            Public Property IsLocalGroup As GartaNia.Fundamentals.Model.Users.Group.GroupTypes = 0
 
 
             ''' <summary>
@@ -263,7 +263,7 @@ Namespace Model.Designer
                 Me.Name = name
             End Sub
 
-            Public Sub New(id As Integer, name As String, isLocalGroup As Group.GroupTypes)
+            Public Sub New(id As Integer, name As String, isLocalGroup As GartaNia.Fundamentals.Model.Users.Group.GroupTypes)
                 Me.New(id, name)
                 Me.IsLocalGroup = isLocalGroup
             End Sub

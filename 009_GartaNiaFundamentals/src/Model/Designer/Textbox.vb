@@ -144,7 +144,7 @@ Namespace Model.Designer
 				_AllowPhoneNumberDialing = value
 			End Set
 		End Property
-		Public ReadOnly Property SuperGridModeSupport As SuperGrid.Mode Implements ISuperGridCellBinding.SuperGridModeSupport
+		Public ReadOnly Property SuperGridModeSupport As GartaNia.Fundamentals.Enums.Designer.SuperGrid.Mode
 			Get
 				Return SuperGrid.Mode.Cell
 			End Get

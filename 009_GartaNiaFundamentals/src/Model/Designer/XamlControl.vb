@@ -855,12 +855,12 @@ Namespace Model.Designer
 #End Region
 
 #Region "Field"
-		Private _Field As Field
-		Public Property Field() As Field
+		Private _Field As GartaNia.Fundamentals.Model.MetaForms.Field
+		Public Property Field() As GartaNia.Fundamentals.Model.MetaForms.Field
 			Get
 				Return _Field
 			End Get
-			Set(ByVal value As Field)
+			Set(ByVal value As GartaNia.Fundamentals.Model.MetaForms.Field)
 				_Field = value
 			End Set
 		End Property

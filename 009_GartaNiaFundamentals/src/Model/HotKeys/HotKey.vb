@@ -11,7 +11,7 @@ Namespace Model.HotKeys
         ''' A null provider throws before any object is built. Values are not checked against the
         ''' enums.
         ''' </summary>
-        Public Shared Function Create(ByVal provider As Provider, ByVal action As HotKeyAction, ByVal keyData As Keys, ByVal nodeType As NodeType, ByVal recordId As Integer) As HotKey
+        Public Shared Function Create(ByVal provider As Provider, ByVal action As HotKeyAction, ByVal keyData As Keys, ByVal nodeType As GartaNia.Fundamentals.Enums.NodeType, ByVal recordId As Integer) As HotKey
             If provider Is Nothing Then Throw New ArgumentNullException("provider")
             Dim newObject As New HotKey(provider) With {.Action = action, .KeyData = keyData, .NodeType = nodeType, .RecordId = recordId}
             Return newObject
@@ -56,12 +56,12 @@ Namespace Model.HotKeys
             End Set
         End Property
 
-        Private _NodeType As NodeType = CType(0, NodeType)
-        Public Property NodeType() As NodeType
+        Private _NodeType As GartaNia.Fundamentals.Enums.NodeType = CType(0, NodeType)
+        Public Property NodeType() As GartaNia.Fundamentals.Enums.NodeType
             Get
                 Return _NodeType
             End Get
-            Set(ByVal value As NodeType)
+            Set(ByVal value As GartaNia.Fundamentals.Enums.NodeType)
                 _NodeType = CType(value, NodeType)
             End Set
         End Property

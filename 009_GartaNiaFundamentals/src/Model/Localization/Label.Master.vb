@@ -340,11 +340,11 @@ Public Class Label : Inherits GartaNiaObject : Implements ICloneable
         End Set
     End Property
 
-    Public ReadOnly Property LangageObject As Model.Language
+    Public ReadOnly Property LangageObject As Model.Localization.Language
         Get
             ' Reading this reads LanguageFilter, so the first access may trigger the settings
             ' lookup.
-            Return Model.Language.LanguagesCasheDict(Provider)(LanguageFilter)
+            Return Model.Localization.Language.LanguagesCasheDict(Provider)(LanguageFilter)
         End Get
     End Property
 

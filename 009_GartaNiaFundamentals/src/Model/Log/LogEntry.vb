@@ -517,7 +517,7 @@ Namespace Model.Log
                 ' AD group changes logged against the ApplicationLogin table are shown as User.
                 ' The stored TableId is not changed. Only TableId_DisplayName reads this value.
                 Select Case Me.ActionId
-                    Case LogEntry.ActionType.AD_AddUserToGroup, LogEntry.ActionType.AD_RemoveUserFromGroup
+                    Case GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.AD_AddUserToGroup, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.AD_RemoveUserFromGroup
                         If Me._TableId = Enums.TableId.ApplicationLogin Then
                             result = Enums.TableId.User
                         End If

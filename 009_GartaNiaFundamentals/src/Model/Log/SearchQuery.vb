@@ -44,7 +44,7 @@ Namespace Model.Log
 
     Private _TableId As TableId = TableId.Patient
     Private _RecordId As Integer = 0
-    Private _ActionIdList As List(Of LogEntry.ActionType)
+    Private _ActionIdList As List(Of GartaNia.Fundamentals.Model.Log.LogEntry.ActionType)
     Private _UserIdList As List(Of Integer)
     Private _TableIdList As List(Of Integer)
     ''' <summary>
@@ -78,12 +78,12 @@ Namespace Model.Log
       End Set
     End Property
 
-    Public Property ActionIdList As List(Of LogEntry.ActionType)
+    Public Property ActionIdList As List(Of GartaNia.Fundamentals.Model.Log.LogEntry.ActionType)
       Get
         ' Created on first read, so the getter never returns Nothing, even after Nothing was
         ' assigned. ActionIdString relies on this when joining.
         If _ActionIdList Is Nothing Then
-          _ActionIdList = New List(Of LogEntry.ActionType)
+          _ActionIdList = New List(Of GartaNia.Fundamentals.Model.Log.LogEntry.ActionType)
         End If
 
         Return _ActionIdList
@@ -95,10 +95,10 @@ Namespace Model.Log
 
     Public Property ActionIdString As String
       Get
-        Return Functions.String(Of LogEntry.ActionType).Join(ActionIdList, LIST_DELIMITER)
+        Return Functions.String(Of GartaNia.Fundamentals.Model.Log.LogEntry.ActionType).Join(ActionIdList, LIST_DELIMITER)
       End Get
       Friend Set(value As String)
-        ActionIdList = Functions.String(Of LogEntry.ActionType).Split(value, LIST_DELIMITER)
+        ActionIdList = Functions.String(Of GartaNia.Fundamentals.Model.Log.LogEntry.ActionType).Split(value, LIST_DELIMITER)
       End Set
     End Property
 

@@ -215,7 +215,7 @@ Public Class DocumentMailListPart
     ''' Empty or Nothing entry data logs nothing. A positive entryDataId overwrites that existing
     ''' entry instead of adding a new one.
     ''' </summary>
-    Public Shared Sub LogDailyMailChanges(provider As Provider, entryData As String, entryDataId As Int32, recordId As Int32, tableId As TableId, actionId As LogEntry.ActionType, logEntryId As Integer)
+    Public Shared Sub LogDailyMailChanges(provider As Provider, entryData As String, entryDataId As Int32, recordId As Int32, tableId As TableId, actionId As GartaNia.Fundamentals.Model.Log.LogEntry.ActionType, logEntryId As Integer)
         If entryData = "" Then Return
         If entryDataId > 0 Then
             LogEntry.Update(provider, entryDataId, entryData)

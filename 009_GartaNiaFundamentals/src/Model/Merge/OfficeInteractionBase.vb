@@ -52,7 +52,7 @@ Namespace Model.Merge
         Protected _AllCountries As GartaNiaObjectList(Of Country)
         Private _GeneralPermission As PermissionHashTable
         Private _DocumentStore As DocumentStore
-        Private _AllFields As GartaNiaObjectList(Of Field)
+        Private _AllFields As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field)
         Private _AllFieldsHashtable As Hashtable
         Private _AllFieldsHashtableLock As String = "lock"
 
@@ -206,7 +206,7 @@ Namespace Model.Merge
                 _DocumentStore = value
             End Set
         End Property
-        Default Public Property AllFields(ByVal provider As Provider) As GartaNiaObjectList(Of Field)
+        Default Public Property AllFields(ByVal provider As Provider) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field)
             Get
                 ' The provider argument is used only on the first load. Later reads return the
                 ' cached list whatever provider is passed.
@@ -218,7 +218,7 @@ Namespace Model.Merge
                 End If
                 Return _AllFields
             End Get
-            Set(value As GartaNiaObjectList(Of Field))
+            Set(value As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field))
                 ' Replacing the list also drops the lowercase lookup table so that it is rebuilt.
                 ' AllNumericFields is not reset.
                 _AllFields = value
@@ -394,10 +394,10 @@ Namespace Model.Merge
         ''' </summary>
         ''' <param name="field">The field.</param>
         ''' <param name="objectType">Type of the object.</param>
-        Protected Function GetFormat(ByVal field As Field, objectType As ObjectType) As String
+        Protected Function GetFormat(ByVal field As GartaNia.Fundamentals.Model.MetaForms.Field, objectType As ObjectType) As String
             Return GetFormat(field, GetDesignCollectionByObjectType(objectType), GetNewDesignCollectionByObjectType(objectType))
         End Function
-        Protected Shared Function GetFormat(ByVal field As Field, ByVal designCollection As Dictionary(Of String, Fundamentals.Objects.Designer.Xaml.XamlControl), newDesignCollection As Dictionary(Of String, Model.Designer.XamlControl)) As String
+        Protected Shared Function GetFormat(ByVal field As GartaNia.Fundamentals.Model.MetaForms.Field, ByVal designCollection As Dictionary(Of String, Fundamentals.Objects.Designer.Xaml.XamlControl), newDesignCollection As Dictionary(Of String, Model.Designer.XamlControl)) As String
             ' The older design collection wins whenever it holds entries. The new collection is
             ' read only when the older one is Nothing or empty. Lookups are by the exact field
             ' name, and patterns exist only for Double, Integer and DateTimePicker controls.
@@ -434,11 +434,11 @@ Namespace Model.Merge
         ''' </summary>
         ''' <param name="field">The field.</param>
         ''' <param name="objectType">Type of the object.</param>
-        Protected Function IsFieldPresentInDesign(ByVal field As Field, objectType As ObjectType) As Boolean
+        Protected Function IsFieldPresentInDesign(ByVal field As GartaNia.Fundamentals.Model.MetaForms.Field, objectType As ObjectType) As Boolean
             Return IsFieldPresentInDesign(field, GetDesignCollectionByObjectType(objectType), GetNewDesignCollectionByObjectType(objectType))
         End Function
 
-        Protected Function IsFieldPresentInDesign(ByVal field As Field, ByVal designCollection As Dictionary(Of String, Fundamentals.Objects.Designer.Xaml.XamlControl), ByVal newDesignCollection As Dictionary(Of String, Model.Designer.XamlControl)) As Boolean
+        Protected Function IsFieldPresentInDesign(ByVal field As GartaNia.Fundamentals.Model.MetaForms.Field, ByVal designCollection As Dictionary(Of String, Fundamentals.Objects.Designer.Xaml.XamlControl), ByVal newDesignCollection As Dictionary(Of String, Model.Designer.XamlControl)) As Boolean
             ' An older collection that is present but empty still ends the search. This differs
             ' from GetFormat, which moves on to the new collection when the older one is empty.
             If designCollection IsNot Nothing Then
@@ -454,7 +454,7 @@ Namespace Model.Merge
             End If
             Return False
         End Function
-        Friend Function GetCustomFieldValue(ByVal customData As String, ByVal field As Field, ByVal objectType As ObjectType, ByVal pattern As String, ByVal cultureName As String, ByVal objectDocument As Document, objectFile As File, objectContact As Contact, showDisplayValue As Boolean) As String
+        Friend Function GetCustomFieldValue(ByVal customData As String, ByVal field As GartaNia.Fundamentals.Model.MetaForms.Field, ByVal objectType As ObjectType, ByVal pattern As String, ByVal cultureName As String, ByVal objectDocument As Document, objectFile As File, objectContact As Contact, showDisplayValue As Boolean) As String
             ' Only formula fields produce a value through this overload; every other type returns
             ' an empty string. For documents and files, the document source is tried before the
             ' file source.
@@ -486,7 +486,7 @@ Namespace Model.Merge
             Return String.Empty
         End Function
 
-        Protected Function GetCustomFieldValue(ByVal data As String, ByVal mergeFieldData As MergeFieldData, ByVal field As Field, ByVal objectType As ObjectType, isSubValue As Boolean, ByVal designCollection As Dictionary(Of String, Model.Designer.XamlControl), ByVal objectDocument As Document, objectFile As File, objectContact As Contact, showDisplayValue As Boolean) As Boolean
+        Protected Function GetCustomFieldValue(ByVal data As String, ByVal mergeFieldData As MergeFieldData, ByVal field As GartaNia.Fundamentals.Model.MetaForms.Field, ByVal objectType As ObjectType, isSubValue As Boolean, ByVal designCollection As Dictionary(Of String, Model.Designer.XamlControl), ByVal objectDocument As Document, objectFile As File, objectContact As Contact, showDisplayValue As Boolean) As Boolean
             Dim fieldFound As Boolean = False
             ' A value already defined on mergeFieldData is kept and counts as found; nothing is
             ' recomputed.
@@ -787,7 +787,7 @@ Namespace Model.Merge
             End If
             Return fieldFound
         End Function
-        Private Function GetCurrencyCodeFieldValueFromCustomData(field As Field, customDataNode As XmlNode) As String
+        Private Function GetCurrencyCodeFieldValueFromCustomData(field As GartaNia.Fundamentals.Model.MetaForms.Field, customDataNode As XmlNode) As String
             If field Is Nothing OrElse field.Type <> BaseFieldType.Double OrElse String.IsNullOrEmpty(field.Name) Then
                 Return String.Empty
             End If
@@ -810,7 +810,7 @@ Namespace Model.Merge
         ''' are only ever set to one value here: isCurrencyControl from the control and
         ''' isCorrectArguments to False. Callers must initialise both before the call.
         ''' </summary>
-        Private Function GetDoubleControlWhereShowCurrencyCode(field As Field, designCollection As Dictionary(Of String, Model.Designer.XamlControl), ByRef isCurrencyControl As Boolean, ByRef isCorrectArguments As Boolean) As Model.Designer.Double.TypeShowCurrencyCode
+        Private Function GetDoubleControlWhereShowCurrencyCode(field As GartaNia.Fundamentals.Model.MetaForms.Field, designCollection As Dictionary(Of String, Model.Designer.XamlControl), ByRef isCurrencyControl As Boolean, ByRef isCorrectArguments As Boolean) As Model.Designer.Double.TypeShowCurrencyCode
             Dim defaultResult As Model.Designer.Double.TypeShowCurrencyCode = Model.Designer.Double.TypeShowCurrencyCode.Prefix
             If field Is Nothing OrElse String.IsNullOrEmpty(field.Name) OrElse designCollection Is Nothing OrElse designCollection.Count = 0 OrElse Not designCollection.ContainsKey(field.Name) Then
                 isCorrectArguments = False
@@ -942,7 +942,7 @@ Namespace Model.Merge
                 Return MathExpression.Evaluate(field.MathExpression, format, NumericFields, AllNumericFields, allCurrenciesRatesList, currencyCode, exceptionType)
             End If
         End Function
-        Protected Sub AddNumericFieldValue(ByVal customdata As String, ByVal field As Field)
+        Protected Sub AddNumericFieldValue(ByVal customdata As String, ByVal field As GartaNia.Fundamentals.Model.MetaForms.Field)
             Dim document As New Xml.XmlDocument
             Try
                 document.LoadXml(customdata)
@@ -1000,14 +1000,14 @@ Namespace Model.Merge
 #End Region
 
 #Region " contacts tags "
-        Protected Function GetDesignerFieldByName(ByVal fieldName As String) As Field
+        Protected Function GetDesignerFieldByName(ByVal fieldName As String) As GartaNia.Fundamentals.Model.MetaForms.Field
             ' The lookup is case-insensitive because the table keys are lowercased.
             If AllFieldsHashtable(Provider).ContainsKey(fieldName.ToLower) Then
                 Return DirectCast(AllFieldsHashtable(Provider)(fieldName.ToLower), Field)
             End If
             Return Nothing
         End Function
-        Protected Function IsPickerField(ByVal field As Field) As Boolean
+        Protected Function IsPickerField(ByVal field As GartaNia.Fundamentals.Model.MetaForms.Field) As Boolean
             If field Is Nothing Then
                 Return False
             Else

@@ -246,7 +246,7 @@ Public Class File
         Return e
     End Function
 
-    Public Shared Function Move(provider As Provider, parentId As Integer, parentType As NodeType) As GartaNiaObjectList(Of Model.NodeBase)
+    Public Shared Function Move(provider As Provider, parentId As Integer, parentType As NodeType) As GartaNiaObjectList(Of Model.Nodes.NodeBase)
 
         If provider Is Nothing Then Throw New ArgumentNullException(NameOf(provider))
 

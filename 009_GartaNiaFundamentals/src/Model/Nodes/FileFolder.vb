@@ -254,9 +254,9 @@ Namespace Model.Nodes
             End Get
         End Property
 
-        Public Property PermissionRootRecordId As Integer Implements INodeWithFilePermissions.PermissionRootRecordId
-        Public Property PermissionRootTableId As TableId Implements INodeWithFilePermissions.PermissionRootTableId
-        Public Property PermissionsDisconnected As Boolean Implements INodeWithFilePermissions.PermissionsDisconnected
+        Public Property PermissionRootRecordId As Integer Implements IObjectWithPermissions.PermissionRootRecordId
+        Public Property PermissionRootTableId As TableId Implements IObjectWithPermissions.PermissionRootTableId
+        Public Property PermissionsDisconnected As Boolean Implements IObjectWithPermissions.PermissionsDisconnected
 
         Private _IsParentFileGeneralArchive As Boolean
 

@@ -71,9 +71,9 @@ Public Class FormFolder
     Public Property ParentFileIsLocked As Boolean = False
 
 
-    Public Property PermissionRootRecordId As Integer Implements GartaNia.Fundamentals.Interfaces.INodeWithFilePermissions.PermissionRootRecordId
-    Public Property PermissionRootTableId As Enums.TableId Implements GartaNia.Fundamentals.Interfaces.INodeWithFilePermissions.PermissionRootTableId
-    Public Property PermissionsDisconnected As Boolean Implements GartaNia.Fundamentals.Interfaces.INodeWithFilePermissions.PermissionsDisconnected
+    Public Property PermissionRootRecordId As Integer Implements GartaNia.Fundamentals.Interfaces.IObjectWithPermissions.PermissionRootRecordId
+    Public Property PermissionRootTableId As Enums.TableId Implements GartaNia.Fundamentals.Interfaces.IObjectWithPermissions.PermissionRootTableId
+    Public Property PermissionsDisconnected As Boolean Implements GartaNia.Fundamentals.Interfaces.IObjectWithPermissions.PermissionsDisconnected
 
     ''' <summary>
     ''' Serializes the object to XML

@@ -647,7 +647,7 @@ Namespace Model.Notification
             End Get
         End Property
 
-        Public Property Parts(IsLoadParts As Boolean) As GartaNiaObjectList(Of Part.Part) Implements IObjectWithParts.Parts
+        Public Property Parts(IsLoadParts As Boolean) As GartaNiaObjectList(Of Part.Part)
             Set(ByVal value As GartaNiaObjectList(Of Part.Part))
                 _Parts = value
             End Set
@@ -684,7 +684,7 @@ Namespace Model.Notification
             End Get
         End Property
 
-        Public Property ConversationItems As GartaNiaObjectList(Of Conversation) Implements IObjectWithConversations.ConversationItems
+        Public Property ConversationItems As GartaNiaObjectList(Of Conversation)
             Get
                 Return Me._ConversationItems
             End Get

@@ -1811,7 +1811,7 @@ Namespace Model.Part
         ''' group must not be Nothing. PartTableId is fixed to Group and PartRecordId to the group
         ''' id, while RecordId and TableId stay unset.
         ''' </summary>
-        Public Shared Function ConvertGroupToPart(group As Group) As Part
+        Public Shared Function ConvertGroupToPart(group As GartaNia.Fundamentals.Model.Users.Group) As Part
             Dim newGroupPart As New GroupPart(group.Provider)
             With newGroupPart
                 .PartRecordId = group.GroupId

@@ -74,7 +74,7 @@ Namespace Model.Preferences
 		''' Reads a two-level document. The settings element holds an "xml" attribute whose value is
 		''' the inner preferences XML, which the instance UnPackXml then parses.
 		''' </summary>
-		Public Shared Function UnPackXml(provider As Provider, xml As String) As HiddenClientPreferences
+		Public Shared Overloads Function UnPackXml(provider As Provider, xml As String) As HiddenClientPreferences
 			Dim preferences = New HiddenClientPreferences(provider)
 
 			Dim xmlDoc = New XmlDocument()

@@ -53,7 +53,7 @@ Namespace Model.Providers
 #Region "Signing"
 
 		Public MustOverride Function Check_SigningApiStutus() As Boolean
-		Public MustOverride Function Check_SigningPortalStutus() As Signing.PortalStatus
+		Public MustOverride Function Check_SigningPortalStutus() As Model.Signing.PortalStatus
 
 #End Region
 

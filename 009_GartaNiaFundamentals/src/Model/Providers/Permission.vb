@@ -58,7 +58,7 @@ Namespace Model.Providers
         Public MustOverride Sub Connect(objectId As Integer, objectTableId As Enums.TableId)
         Public MustOverride Sub Unroot(objectId As Integer, objectTableId As Enums.TableId)
 
-        Public MustOverride Function LoadPermissionRootForObject(objectId As Integer, objectTableId As Enums.TableId) As Nodes.NodeBase
+        Public MustOverride Function LoadPermissionRootForObject(objectId As Integer, objectTableId As Enums.TableId) As Model.Nodes.NodeBase
 
         Public Sub New(ByVal provider As Provider)
             MyBase.New(provider)

@@ -6,7 +6,7 @@ Namespace Model.Providers
 
     ''' <summary>
     ''' Abstract store for workflows. The namespace Model.Workflow and this class share the name, so
-    ''' the model type is written out as Workflow.Workflow.
+    ''' the model type is written out as Model.Workflow.Workflow.
     ''' </summary>
     Public MustInherit Class Workflow
         Inherits ProviderBase(Of GartaNia.Fundamentals.Model.Workflow.Workflow)

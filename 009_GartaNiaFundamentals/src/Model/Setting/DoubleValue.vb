@@ -4,22 +4,22 @@ Namespace Model.Setting
     Inherits GartaNia.Fundamentals.Model.Setting.Value
 
 #Region "constructor"
-    Friend Sub New(ByVal provider As Model.Provider, ByVal setting As Enums.SettingEnum, valueString As String, valueUserString As String)
+    Friend Sub New(ByVal provider As Model.Provider, ByVal setting As GartaNia.Fundamentals.Model.Setting.SettingEnum, valueString As String, valueUserString As String)
       MyBase.New(provider, setting, valueString, valueUserString)
     End Sub
 #End Region
 
 #Region "public properties"
-    Default Public Overloads Property Value(ByVal typeSetting As Enums.TypeSetting) As Double
+    Default Public Overloads Property Value(ByVal typeSetting As GartaNia.Fundamentals.Model.Setting.TypeSetting) As Double
       Get
         Dim v As Double
 
         Dim tmpString As String
         ' An empty user value falls back to the admin value.
-        If typeSetting = Enums.TypeSetting.UserSetting AndAlso Not String.IsNullOrEmpty(ValueString(Enums.TypeSetting.UserSetting, False)) Then
-          tmpString = ValueString(Enums.TypeSetting.UserSetting, False)
+        If typeSetting = GartaNia.Fundamentals.Model.Setting.TypeSetting.UserSetting AndAlso Not String.IsNullOrEmpty(ValueString(GartaNia.Fundamentals.Model.Setting.TypeSetting.UserSetting, False)) Then
+          tmpString = ValueString(GartaNia.Fundamentals.Model.Setting.TypeSetting.UserSetting, False)
         Else
-          tmpString = ValueString(Enums.TypeSetting.AdminSetting, False)
+          tmpString = ValueString(GartaNia.Fundamentals.Model.Setting.TypeSetting.AdminSetting, False)
         End If
 
         If String.IsNullOrEmpty(tmpString) Then

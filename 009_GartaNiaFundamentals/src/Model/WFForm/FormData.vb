@@ -335,7 +335,7 @@ Namespace Model.WFForm
 
 #Region "Conversation"
         Private _ConversationItems As GartaNiaObjectList(Of Conversation)
-        Public Property ConversationItems As GartaNiaObjectList(Of Conversation) Implements IObjectWithConversations.ConversationItems
+        Public Property ConversationItems As GartaNiaObjectList(Of Conversation)
             Get
                 Return _ConversationItems
             End Get

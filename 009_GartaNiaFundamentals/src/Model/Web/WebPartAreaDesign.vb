@@ -491,7 +491,7 @@ Namespace Model.Web
             Return provider.WebPartAreaDesign.LoadByParentId(parentId, parentType)
         End Function
 
-        Public Shared Sub Delete(ByVal provider As Provider, ByVal WebPartAreaDesignId As Integer)
+        Public Shared Overloads Sub Delete(ByVal provider As Provider, ByVal WebPartAreaDesignId As Integer)
             If provider Is Nothing Then
                 Throw New ArgumentNullException("provider")
             End If
@@ -753,7 +753,7 @@ Namespace Model.Web
         ''' The returned id is not written back to the passed design. The instance Save below does
         ''' that.
         ''' </summary>
-        Public Shared Function Save(ByVal provider As Provider, ByVal WebPartAreaDesign As WebPartAreaDesign) As Integer
+        Public Shared Overloads Function Save(ByVal provider As Provider, ByVal WebPartAreaDesign As WebPartAreaDesign) As Integer
             If provider Is Nothing Then
                 Throw New ArgumentNullException("provider")
             End If

@@ -207,7 +207,7 @@ Namespace Model.Web
     ''' Returns the id from the provider. This method does not itself assign that id to the passed
     ''' object.
     ''' </summary>
-    Public Shared Function Save(ByVal provider As Provider, ByVal WebSubscribedAction As WebSubscribedAction) As Integer
+    Public Shared Overloads Function Save(ByVal provider As Provider, ByVal WebSubscribedAction As WebSubscribedAction) As Integer
       If provider Is Nothing Then
         Throw New ArgumentNullException("provider")
       End If
@@ -228,7 +228,7 @@ Namespace Model.Web
     ''' WebSiteSubscription stay at their defaults. A null provider fails in Create with
     ''' ArgumentNullException.
     ''' </summary>
-    Public Shared Function Save(ByVal provider As Provider,
+    Public Shared Overloads Function Save(ByVal provider As Provider,
                                 ByVal webCommentId As Integer,
                                 ByVal documentId As Integer,
                                 ByVal streamFolderId As Integer,

@@ -158,7 +158,7 @@ Namespace Model.Web
       Return provider.WebTrustedSite.LoadAll()
     End Function
 
-    Public Shared Sub Delete(ByVal provider As Provider, ByVal WebTrustedSiteId As Integer)
+    Public Shared Overloads Sub Delete(ByVal provider As Provider, ByVal WebTrustedSiteId As Integer)
       If provider Is Nothing Then
         Throw New ArgumentNullException("provider")
       End If
@@ -175,7 +175,7 @@ Namespace Model.Web
       WebTrustedSiteId = 0
     End Sub
 
-    Public Shared Function Save(ByVal provider As Provider, ByVal WebTrustedSite As WebTrustedSite) As Integer
+    Public Shared Overloads Function Save(ByVal provider As Provider, ByVal WebTrustedSite As WebTrustedSite) As Integer
       If provider Is Nothing Then
         Throw New ArgumentNullException("provider")
       End If

@@ -140,7 +140,7 @@ Namespace Model.Web
       provider.WebVisit.Delete(webVisitId)
     End Sub
 
-    Public Shared Function Save(ByVal provider As Provider, ByVal webVisit As WebVisit) As Integer
+    Public Shared Overloads Function Save(ByVal provider As Provider, ByVal webVisit As WebVisit) As Integer
       If provider Is Nothing Then
         Throw New ArgumentNullException("provider")
       End If

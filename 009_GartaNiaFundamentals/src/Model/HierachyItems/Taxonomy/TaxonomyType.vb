@@ -66,7 +66,7 @@ Namespace Model.HierachyItems.Taxonomy
         End Function
 
         Public Shared Sub SaveList(provider As Provider, taxonomyTypeList As GartaNiaObjectList(Of TaxonomyType),
-                                   tableId As Enums.TableId, recordId As Integer, logEntryId As Integer, logEntryDataId As Integer, logActionType As Log.LogEntry.ActionType)
+                                   tableId As Enums.TableId, recordId As Integer, logEntryId As Integer, logEntryDataId As Integer, logActionType As GartaNia.Fundamentals.Model.Log.LogEntry.ActionType)
             If (provider Is Nothing) Then
                 Throw New ArgumentNullException("provider")
             End If

@@ -220,7 +220,7 @@ Namespace Model.Providers.Database
 
             ' The delete log entry is written before the row is removed. If the delete then fails,
             ' the entry remains.
-            Log.LogEntry.Log(DatabaseProvider, contactId, TableId.Companies, DatabaseProvider.UserId, Log.LogEntry.ActionType.Delete, "", "", 0)
+            Log.LogEntry.Log(DatabaseProvider, contactId, TableId.Companies, DatabaseProvider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.Delete, "", "", 0)
 
             Dim con As SqlConnection = New SqlConnection(DatabaseProvider.ConnectionString)
             Dim cmd As SqlCommand = New SqlCommand("Contact_Delete", con)
@@ -249,7 +249,7 @@ Namespace Model.Providers.Database
             ' Every id is logged before the procedure runs, so a non-numeric entry makes CType
             ' throw before anything is deleted.
             For Each s As String In contacts
-                If String.IsNullOrEmpty(s) = False Then Log.LogEntry.Log(DatabaseProvider, CType(s, Integer), TableId.Companies, DatabaseProvider.UserId, Log.LogEntry.ActionType.Delete, "", "", 0)
+                If String.IsNullOrEmpty(s) = False Then Log.LogEntry.Log(DatabaseProvider, CType(s, Integer), TableId.Companies, DatabaseProvider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.Delete, "", "", 0)
             Next
 
             Dim con As SqlConnection = New SqlConnection(DatabaseProvider.ConnectionString)
@@ -431,7 +431,7 @@ Namespace Model.Providers.Database
         Public Overrides Sub Merge(sourceRecordId As Integer, destinationRecordId As Integer, override As Boolean)
 
             ' Only the source record is logged, before the merge procedure runs.
-            Log.LogEntry.Log(DatabaseProvider, sourceRecordId, TableId.Companies, DatabaseProvider.UserId, Log.LogEntry.ActionType.JoinCompanies, "", "", 0)
+            Log.LogEntry.Log(DatabaseProvider, sourceRecordId, TableId.Companies, DatabaseProvider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.JoinCompanies, "", "", 0)
 
             Dim con As SqlConnection = New SqlConnection(DatabaseProvider.ConnectionString)
             Dim cmd As SqlCommand = New SqlCommand("Contact_CompanyMerge", con)
@@ -469,7 +469,7 @@ Namespace Model.Providers.Database
 
             ' The log entry is written after the procedure succeeds, under the person id with
             ' TableId.Companies. DisablePrimaryPerson writes no log entry.
-            Log.LogEntry.Log(DatabaseProvider, personId, TableId.Companies, DatabaseProvider.UserId, Log.LogEntry.ActionType.SetAsPrimaryPerson, "", "", 0)
+            Log.LogEntry.Log(DatabaseProvider, personId, TableId.Companies, DatabaseProvider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.SetAsPrimaryPerson, "", "", 0)
         End Sub
 
         ''' <summary>

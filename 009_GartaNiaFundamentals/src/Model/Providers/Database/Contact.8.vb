@@ -509,7 +509,7 @@ Namespace Model.Providers.Database
 		''' </summary>
 		Private Sub Debug_TrackSearchParameters(searchFor As String,
 												searchPreferences As AddressBookSearchUserPreferences,
-												searchFilter As SearchFilter.SearchFilter,
+												searchFilter As GartaNia.Fundamentals.Model.SearchFilter.SearchFilter,
 												tableId As TableId,
 												contactTypeId As String,
 												letter As String,

@@ -10,7 +10,7 @@ Namespace Model.Providers.Database
     Partial Public Class OrganizationHierachy
         Inherits Fundamentals.Model.Providers.OrganizationHierachy
 
-        Private Sub FillProperties(ByVal item As Document, ByVal OUDR As OrganizationHierachy.OrganizationHierachy_LoadAgendaItemById)
+        Private Overloads Sub FillProperties(ByVal item As Document, ByVal OUDR As OrganizationHierachy.OrganizationHierachy_LoadAgendaItemById)
             With item
                 .Id = OUDR.id
                 .Type = NodeType.Document

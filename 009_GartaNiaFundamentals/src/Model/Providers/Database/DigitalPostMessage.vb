@@ -814,7 +814,7 @@ Namespace Model.Providers.Database
 
             ' Written only after the update succeeded. The entry goes to the document's log, keyed
             ' by brs.DocumentId.
-            Log.LogEntry.Log(DatabaseProvider, brs.DocumentId, TableId.Message, createdById, Log.LogEntry.ActionType.SentToDigitalMail, "", logEntryChanges, 0)
+            Log.LogEntry.Log(DatabaseProvider, brs.DocumentId, TableId.Message, createdById, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.SentToDigitalMail, "", logEntryChanges, 0)
 
           Catch ex As Exception
             ' A failure for one receipt is logged and the loop moves on to the next receipt.

@@ -79,7 +79,7 @@ Namespace Model.Providers.Database
 
             ' The entry is logged against the document, not the shipment. The shipment id is
             ' carried only inside logData.
-            Log.LogEntry.Log(Me.DatabaseProvider, dataReaderDocumentId, Enums.TableId.Document, userId, Log.LogEntry.ActionType.SentToDigitalMail, "", logData, 0)
+            Log.LogEntry.Log(Me.DatabaseProvider, dataReaderDocumentId, Enums.TableId.Document, userId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.SentToDigitalMail, "", logData, 0)
           Catch ex As Exception
             Log.LogException.LogFromServer(Me.DatabaseProvider, ex, True)
           End Try
@@ -392,7 +392,7 @@ Namespace Model.Providers.Database
     ''' Uses the full Load wrapper, so search results carry DocumentTitle, HasAttachments and
     ''' UsePdfUa, unlike LoadByStatus.
     ''' </summary>
-    Public Overrides Function LoadBySearchQuery(ByVal searchQuery As SearchQuery) As GartaNiaObjectList(Of Shipment)
+    Public Overrides Function LoadBySearchQuery(ByVal searchQuery As GartaNia.Fundamentals.Model.DigitalPost.SearchQuery) As GartaNiaObjectList(Of Shipment)
 
       Dim __List As New GartaNiaObjectList(Of Shipment)
 

@@ -114,7 +114,7 @@ Namespace Model.Providers.Database
         ''' Each user column goes through UserInformation.LoadById, so one row can cost several user
         ''' lookups, plus the tree path lookup.
         ''' </summary>
-        Private Sub FillProperties(ObjectData As GartaNia.Fundamentals.Model.Document, dr As Document_LoadDocumentsBySequenceYear)
+        Private Overloads Sub FillProperties(ObjectData As GartaNia.Fundamentals.Model.Document, dr As Document_LoadDocumentsBySequenceYear)
             'this Subroutine adds all the properties to the document
             With ObjectData
                 .Id = dr.DocumentId
@@ -350,7 +350,7 @@ Namespace Model.Providers.Database
         ''' Each user column goes through UserInformation.LoadById, and OneDriveItem costs one more
         ''' lookup, so a single row triggers several extra queries.
         ''' </summary>
-        Private Sub FillProperties(ObjectData As GartaNia.Fundamentals.Model.Document, dr As DocumentLoadById)
+        Private Overloads Sub FillProperties(ObjectData As GartaNia.Fundamentals.Model.Document, dr As DocumentLoadById)
             'this Subroutine adds all the properties to the document
             With ObjectData
                 .Id = dr.DocumentId
@@ -638,7 +638,7 @@ Namespace Model.Providers.Database
         ''' this row costs no extra queries. The version gets only its id, dates, numbers, flags and
         ''' path.
         ''' </summary>
-        Private Sub FillProperties(ObjectData As GartaNia.Fundamentals.Model.Document, dr As Document_LoadAllMarkedOfflineInFile)
+        Private Overloads Sub FillProperties(ObjectData As GartaNia.Fundamentals.Model.Document, dr As Document_LoadAllMarkedOfflineInFile)
             'this Subroutine adds all the properties to the document
             With ObjectData
                 .Id = dr.DocumentId

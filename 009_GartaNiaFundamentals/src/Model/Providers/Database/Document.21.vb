@@ -66,8 +66,8 @@ Namespace Model.Providers.Database
 			End Get
 		End Property
 
-		Private Shadows _License As License.License = Nothing
-		Private Shadows ReadOnly Property License() As License.License
+		Private Shadows _License As GartaNia.Fundamentals.Model.License.License = Nothing
+		Private Shadows ReadOnly Property License() As GartaNia.Fundamentals.Model.License.License
 			Get
 				' The license is fetched on first access and cached for this instance; if the
 				' lookup returns Nothing, it is tried again on the next access.

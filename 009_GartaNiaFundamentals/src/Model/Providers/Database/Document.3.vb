@@ -25,7 +25,7 @@ Namespace Model.Providers.Database
         Inherits Providers.Document
 
         'Includes the @DocsOpenSave and @UseCreated fields
-        Public Overrides Function CheckIn(documentVersion As DocumentVersion, documentId As Integer, comment As String, actionType As ActionType, keepDocumentCheckedOut As Boolean, cultureInfo As String, logAction As DocumentVersionLogAction, docsOpen As Boolean, userId As Integer, logActionType As GartaNia.Fundamentals.Model.Log.LogEntry.ActionType, setlastEditedDate As Boolean, pathToThumbnail As String, setCurrentPublished As Boolean, lastEditedDate As Date, publishedDate As Date, skipChangingLastEditedPublished As Boolean, newStatusId As Integer, homeDirectoryPath As String, ByRef feedBackMessages As String, Optional contentPath As String = "", Optional isSilentCheckin As Boolean = False, Optional ByRef prev_pathToThumbnail As String = "") As Integer
+        Public Overrides Function CheckIn(documentVersion As GartaNia.Fundamentals.Model.DocumentVersion, documentId As Integer, comment As String, actionType As ActionType, keepDocumentCheckedOut As Boolean, cultureInfo As String, logAction As DocumentVersionLogAction, docsOpen As Boolean, userId As Integer, logActionType As GartaNia.Fundamentals.Model.Log.LogEntry.ActionType, setlastEditedDate As Boolean, pathToThumbnail As String, setCurrentPublished As Boolean, lastEditedDate As Date, publishedDate As Date, skipChangingLastEditedPublished As Boolean, newStatusId As Integer, homeDirectoryPath As String, ByRef feedBackMessages As String, Optional contentPath As String = "", Optional isSilentCheckin As Boolean = False, Optional ByRef prev_pathToThumbnail As String = "") As Integer
             ' Delegates to CheckInRetry and repeats it while the database reports a deadlock.
             ' Returns the new document version id.
             Dim documentVersionId As Integer
@@ -312,7 +312,7 @@ Namespace Model.Providers.Database
         ''' Maps one row of Document_LoadListFromListId onto a document, including the latest
         ''' version when the row has one.
         ''' </summary>
-        Private Sub FillProperties(ObjectData As GartaNia.Fundamentals.Model.Document, dr As Document_LoadListFromListId)
+        Private Overloads Sub FillProperties(ObjectData As GartaNia.Fundamentals.Model.Document, dr As Document_LoadListFromListId)
             With ObjectData
                 .Id = dr.DocumentId
                 .ParentId = dr.RefNodeId
@@ -472,7 +472,7 @@ Namespace Model.Providers.Database
         ''' Maps one row of the web listing procedure onto a document. Only version numbers and file
         ''' paths of the active version are filled.
         ''' </summary>
-        Private Sub FillProperties(ObjectData As GartaNia.Fundamentals.Model.Document, dr As Document_LoadDocumentListWebPartDocumentsByParent)
+        Private Overloads Sub FillProperties(ObjectData As GartaNia.Fundamentals.Model.Document, dr As Document_LoadDocumentListWebPartDocumentsByParent)
             ObjectData.Id = dr.DocumentId
             ObjectData.ParentId = dr.RefNodeId
             ObjectData.ParentType = CType(dr.NodeType, NodeType)

@@ -100,7 +100,7 @@ Partial Public Class Document
     ''' procedure. For example, this overload sets no CustomData or display names, while the one for
     ''' LoadByWebCommentAttachmentId does.
     ''' </summary>
-    Private Sub FillProperties(ObjectData As Model.Document, dr As Document_LoadCheckedOutFromWebClient)
+    Private Overloads Sub FillProperties(ObjectData As Model.Document, dr As Document_LoadCheckedOutFromWebClient)
         With ObjectData
             .Id = CType(dr.DocumentId, Integer)
             .ParentId = CType(dr.RefNodeId, Integer)
@@ -212,7 +212,7 @@ Partial Public Class Document
         Return oResult
     End Function
 
-    Private Sub FillProperties(ObjectData As Model.Document, dr As DocumentLoadByWebCommentAttachmentId)
+    Private Overloads Sub FillProperties(ObjectData As Model.Document, dr As DocumentLoadByWebCommentAttachmentId)
         With ObjectData
             .Id = CType(dr.DocumentId, Integer)
             .ParentId = CType(dr.RefNodeId, Integer)
@@ -323,7 +323,7 @@ Partial Public Class Document
         Return oResult
     End Function
 
-    Private Sub FillProperties(ObjectData As Model.Document, dr As Document_LoadDocumentListByDocumentIds)
+    Private Overloads Sub FillProperties(ObjectData As Model.Document, dr As Document_LoadDocumentListByDocumentIds)
         With ObjectData
             .Id = CType(dr.DocumentId, Integer)
             .ParentId = CType(dr.RefNodeId, Integer)
@@ -432,7 +432,7 @@ Partial Public Class Document
         Return oResult
     End Function
 
-    Private Sub FillProperties(ObjectData As Model.Document, dr As Document_LoadByOneDriveIds)
+    Private Overloads Sub FillProperties(ObjectData As Model.Document, dr As Document_LoadByOneDriveIds)
         With ObjectData
             .Id = CType(dr.DocumentId, Integer)
             .ParentId = CType(dr.RefNodeId, Integer)

@@ -210,7 +210,7 @@ Namespace Model.Providers.Database
         ''' Mapping for the by-parent template rows. It is the only one that sets EmailSubject, from
         ''' the EmailTemplateSubject column.
         ''' </summary>
-        Private Sub FillProperties(ByVal ObjectData As Model.Document, ByVal dr As DocumentLoadTemplatesByParentId_Wrapper)
+        Private Overloads Sub FillProperties(ByVal ObjectData As Model.Document, ByVal dr As DocumentLoadTemplatesByParentId_Wrapper)
             ObjectData.Id = dr.DocumentId
             ObjectData.ParentId = dr.RefNodeId
             ObjectData.ParentType = dr.NodeType
@@ -251,7 +251,7 @@ Namespace Model.Providers.Database
         ''' Used by LoadReportTemplatesByFileTypeId further down. It maps the same columns as the
         ''' by-parent overload, minus EmailSubject.
         ''' </summary>
-        Private Sub FillProperties(ByVal ObjectData As Model.Document, ByVal dr As DocumentLoadReportTemplatesByFileTypeId_Wrapper)
+        Private Overloads Sub FillProperties(ByVal ObjectData As Model.Document, ByVal dr As DocumentLoadReportTemplatesByFileTypeId_Wrapper)
             ObjectData.Id = dr.DocumentId
             ObjectData.ParentId = dr.RefNodeId
             ObjectData.ParentType = dr.NodeType
@@ -347,7 +347,7 @@ Namespace Model.Providers.Database
         ''' This mapping adds preview and thumbnail paths, a template path, a version number, the
         ''' creation path and a description on top of the common columns.
         ''' </summary>
-        Private Sub FillProperties(ObjectData As Model.Document, ByVal dr As DocumentLoadRelatedTemplates_Wrapper)
+        Private Overloads Sub FillProperties(ObjectData As Model.Document, ByVal dr As DocumentLoadRelatedTemplates_Wrapper)
             ObjectData.Id = dr.DocumentId
             ObjectData.ParentId = dr.RefNodeId
             ObjectData.ParentType = dr.NodeType
@@ -449,7 +449,7 @@ Namespace Model.Providers.Database
         ''' This mapping reads no FileId column and sets no Description, PathToPreview or
         ''' PathToThumbnail.
         ''' </summary>
-        Private Sub FillProperties(ObjectData As Model.Document, ByVal dr As DocumentLoadAllRelatedTemplates_Wrapper)
+        Private Overloads Sub FillProperties(ObjectData As Model.Document, ByVal dr As DocumentLoadAllRelatedTemplates_Wrapper)
             ObjectData.Id = dr.DocumentId
             ObjectData.ParentId = dr.RefNodeId
             ObjectData.ParentType = dr.NodeType
@@ -535,7 +535,7 @@ Namespace Model.Providers.Database
             Return result
         End Function
 
-        Private Sub FillProperties(ByVal ObjectData As Model.Document, ByVal dr As DocumentLoadRelatedTemplatesByFileTypeId_Wrapper)
+        Private Overloads Sub FillProperties(ByVal ObjectData As Model.Document, ByVal dr As DocumentLoadRelatedTemplatesByFileTypeId_Wrapper)
             ObjectData.Id = dr.DocumentId
             ObjectData.ParentId = dr.RefNodeId
             ObjectData.ParentType = dr.NodeType

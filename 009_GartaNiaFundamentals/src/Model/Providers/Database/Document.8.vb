@@ -271,7 +271,7 @@ Partial Public Class Document
   ''' There is one FillProperties overload per reader wrapper, because each procedure returns a
   ''' different set of columns. Fields a wrapper lacks keep their defaults.
   ''' </summary>
-  Private Sub FillProperties(ByVal ObjectData As Model.Document, ByVal dr As Document_LoadDocumentByIdentity)
+  Private Overloads Sub FillProperties(ByVal ObjectData As Model.Document, ByVal dr As Document_LoadDocumentByIdentity)
     ObjectData.Id = dr.DocumentId
     ObjectData.ParentId = dr.RefNodeId
     ' CType does not check the range, so an integer with no matching NodeType member still
@@ -382,7 +382,7 @@ Partial Public Class Document
   ''' This overload sets no creation, edit or publish audit fields and no user display names, so
   ''' those stay at their defaults.
   ''' </summary>
-  Private Sub FillProperties(ByVal ObjectData As Model.Document, ByVal dr As LoadAllByFileId)
+  Private Overloads Sub FillProperties(ByVal ObjectData As Model.Document, ByVal dr As LoadAllByFileId)
     ObjectData.Id = dr.DocumentId
     ObjectData.ParentId = dr.RefNodeId
     ObjectData.ParentType = CType(dr.NodeType, Enums.NodeType)
@@ -601,7 +601,7 @@ Partial Public Class Document
   ''' This is the only overload that fills the publisher's name, the publisher's display name and
   ''' the phrase-merge settings.
   ''' </summary>
-  Private Sub FillProperties(ByVal ObjectData As Model.Document, ByVal dr As LoadPhrasesByIdListDR_Wrapper)
+  Private Overloads Sub FillProperties(ByVal ObjectData As Model.Document, ByVal dr As LoadPhrasesByIdListDR_Wrapper)
     ObjectData.Id = dr.DocumentId
     ObjectData.ParentId = dr.RefNodeId
     ObjectData.ParentType = CType(dr.NodeType, Enums.NodeType)

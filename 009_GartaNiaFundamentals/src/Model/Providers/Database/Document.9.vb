@@ -21,7 +21,7 @@ Partial Public Class Document
 
 #Region "Generate Functions And Subs"
 
-    Private Sub FillProperties(ByVal ObjectData As Fundamentals.Model.Document, ByVal dr As LoadPhrasesByCustomFieldNameListDR_Wrapper)
+    Private Overloads Sub FillProperties(ByVal ObjectData As Fundamentals.Model.Document, ByVal dr As LoadPhrasesByCustomFieldNameListDR_Wrapper)
         ObjectData.Id = dr.DocumentId
         ObjectData.ParentId = dr.RefNodeId
         ' CType from an integer to an enum performs no range check, so a NodeType value the enum
@@ -112,7 +112,7 @@ Partial Public Class Document
     ''' Unlike the custom-field-name overload, this one does not set PhraseMergePostAlias. Documents
     ''' loaded by merge type keep its initial value.
     ''' </summary>
-    Private Sub FillProperties(ByVal ObjectData As Fundamentals.Model.Document, ByVal dr As LoadPhrasesByMergeTypeDR_Wrapper)
+    Private Overloads Sub FillProperties(ByVal ObjectData As Fundamentals.Model.Document, ByVal dr As LoadPhrasesByMergeTypeDR_Wrapper)
         ObjectData.Id = dr.DocumentId
         ObjectData.ParentId = dr.RefNodeId
         ObjectData.ParentType = CType(dr.NodeType, NodeType)
@@ -441,7 +441,7 @@ Partial Public Class Document
     ''' Fills only identity, parent, title, type, name and extension. Every other property keeps its
     ''' initial value, so these objects are suitable for listings, not for editing.
     ''' </summary>
-    Private Sub FillProperties(ByVal ObjectData As Fundamentals.Model.Document, ByVal dr As Document_LoadLoadTitlesByParent)
+    Private Overloads Sub FillProperties(ByVal ObjectData As Fundamentals.Model.Document, ByVal dr As Document_LoadLoadTitlesByParent)
         ObjectData.Id = dr.DocumentId
         ObjectData.ParentId = dr.RefNodeId
         ObjectData.ParentType = CType(dr.NodeType, NodeType)
@@ -511,7 +511,7 @@ Partial Public Class Document
     ''' This overload sets no Name, Guid, check-out fields or display names, and performs no user
     ''' lookups. It adds link, status, identity and lock fields instead.
     ''' </summary>
-    Private Sub FillProperties(ByVal ObjectData As Fundamentals.Model.Document, ByVal dr As LoadByNodeIdClass)
+    Private Overloads Sub FillProperties(ByVal ObjectData As Fundamentals.Model.Document, ByVal dr As LoadByNodeIdClass)
         ObjectData.Id = dr.DocumentId
         ObjectData.ParentId = dr.RefNodeId
         ObjectData.ParentType = CType(dr.NodeType, NodeType)

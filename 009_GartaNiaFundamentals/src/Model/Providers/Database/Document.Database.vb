@@ -12,7 +12,7 @@ Namespace Model.Providers.Database
         ''' columns triggers a separate UserInformation.LoadById call, so filling one document makes
         ''' five lookups.
         ''' </summary>
-        Private Sub FillProperties(ObjectData As GartaNia.Fundamentals.Model.Document, dr As Document.DocumentLoadByIdWithSearchData)
+        Private Overloads Sub FillProperties(ObjectData As GartaNia.Fundamentals.Model.Document, dr As Document.DocumentLoadByIdWithSearchData)
             ObjectData.Id = dr.DocumentId
             ObjectData.ParentId = dr.RefNodeId
             ObjectData.ParentType = CType(dr.NodeType, Enums.NodeType)
@@ -83,7 +83,7 @@ Namespace Model.Providers.Database
         ''' Maps one row of Document_LoadByParentId. Unlike the by-id overload, it also builds
         ''' LatestVersion, the preview and thumbnail paths, and LetterMailingListId.
         ''' </summary>
-        Private Sub FillProperties(ObjectData As GartaNia.Fundamentals.Model.Document, dr As Document.Document_LoadDocumentListByParentId)
+        Private Overloads Sub FillProperties(ObjectData As GartaNia.Fundamentals.Model.Document, dr As Document.Document_LoadDocumentListByParentId)
             With ObjectData
                 .Id = dr.DocumentId
                 .ParentId = dr.RefNodeId
@@ -180,7 +180,7 @@ Namespace Model.Providers.Database
         ''' Maps one row of Document_SelectAllInFile. It adds DocumentStoreName and LatestVersion
         ''' but does not set LetterMailingListId.
         ''' </summary>
-        Private Sub FillProperties(ObjectData As GartaNia.Fundamentals.Model.Document, dr As Document.Document_LoadAllOnlineDocumentsInFile)
+        Private Overloads Sub FillProperties(ObjectData As GartaNia.Fundamentals.Model.Document, dr As Document.Document_LoadAllOnlineDocumentsInFile)
             With ObjectData
                 .Id = dr.DocumentId
                 .ParentId = dr.RefNodeId
@@ -295,7 +295,7 @@ Namespace Model.Providers.Database
         ''' Only Id, Title and the property-edit fields are filled. Every other property keeps the
         ''' value the constructor gave it.
         ''' </summary>
-        Private Sub FillProperties(ObjectData As GartaNia.Fundamentals.Model.Document, dr As Document.Document_LoadWordDocument)
+        Private Overloads Sub FillProperties(ObjectData As GartaNia.Fundamentals.Model.Document, dr As Document.Document_LoadWordDocument)
             With ObjectData
                 .Id = dr.DocumentId
                 .Title = dr.Title

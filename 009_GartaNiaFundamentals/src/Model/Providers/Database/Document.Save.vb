@@ -429,7 +429,7 @@ Namespace Model.Providers.Database
 			Return doc
 		End Function
 
-		Private Sub FillProperties(ByVal ObjectData As Model.Document, ByVal dr As Document_VerifyPhraseMergeOptions)
+		Private Overloads Sub FillProperties(ByVal ObjectData As Model.Document, ByVal dr As Document_VerifyPhraseMergeOptions)
 
 			With ObjectData
 

@@ -187,7 +187,7 @@ Namespace Model.Providers.Database
     Public Overrides Function IsConvertedToPdf(documentId As Integer) As Boolean
       Throw New NotImplementedException()
     End Function
-    Public Overrides Function ArchiveToZip(documentListId As GartaNiaObjectList(Of DocumentKey), destinationFileName As String) As String
+    Public Overrides Function ArchiveToZip(documentListId As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.DocumentKey), destinationFileName As String) As String
       Throw New NotImplementedException
     End Function
 

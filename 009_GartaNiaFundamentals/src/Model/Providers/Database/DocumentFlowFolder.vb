@@ -33,7 +33,7 @@ Namespace Model.Providers.Database
 		''' Results are keyed by FolderType, so the procedure is expected to return at most one row
 		''' per folder type.
 		''' </summary>
-		Public Overrides Function LoadFolders() As GartaNiaDictionary(Of Notification.DocumentFlowFolder.FolderTypes, Notification.DocumentFlowFolder)
+		Public Overrides Function LoadFolders() As GartaNiaDictionary(Of Notification.DocumentFlowFolder.FolderTypes, GartaNia.Fundamentals.Model.Notification.DocumentFlowFolder)
 			Dim objectDataList As New GartaNiaDictionary(Of Notification.DocumentFlowFolder.FolderTypes, Notification.DocumentFlowFolder)
 			Dim objectData As Notification.DocumentFlowFolder
 			Dim dr As DocumentFlowFolder_LoadFolders

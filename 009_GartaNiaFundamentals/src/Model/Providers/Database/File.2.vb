@@ -323,7 +323,7 @@ Namespace Model.Providers.Database
             Return objectData
         End Function
 
-        Private Sub FillProperties(ByVal ObjectData As Fundamentals.Model.File, dr As FileLoadByMetaformField)
+        Private Shadows Sub FillProperties(ByVal ObjectData As Fundamentals.Model.File, dr As FileLoadByMetaformField)
             ObjectData.Id = dr.FileID
             ObjectData.OUId = dr.OUId
             ObjectData.ParentFileId = dr.RefFileId
@@ -531,7 +531,7 @@ Namespace Model.Providers.Database
         ''' Fills fewer fields than the metaform loader. ParentFileId, TypeId, NodeType, Status,
         ''' Number and CustomData keep the defaults of a new File.
         ''' </summary>
-        Private Sub FillProperties(objectData As Fundamentals.Model.File, dr As FileTryFindFileByName)
+        Private Shadows Sub FillProperties(objectData As Fundamentals.Model.File, dr As FileTryFindFileByName)
             objectData.Id = dr.FileId
             objectData.OUId = dr.OUId
             objectData.Guid = dr.GUID

@@ -131,7 +131,7 @@ Namespace Model.Providers.Database
         ''' One FillProperties overload exists per reader type. Overload resolution picks the
         ''' mapping from the static type of dr.
         ''' </summary>
-        Private Sub FillProperties(ByVal ObjectData As Model.File, ByVal dr As File_LoadByIdentity)
+        Private Shadows Sub FillProperties(ByVal ObjectData As Model.File, ByVal dr As File_LoadByIdentity)
             ObjectData.Id = dr.FileID
             ObjectData.OUId = dr.OUId
             ObjectData.ParentFileId = dr.RefFileId
@@ -231,7 +231,7 @@ Namespace Model.Providers.Database
         ''' <summary>
         ''' Maps a row from File_LoadMyOpenFiles onto a tree node for a file.
         ''' </summary>
-        Private Sub FillProperties(ByVal objectData As GartaNia.Fundamentals.Model.Nodes.File, ByVal dr As File_LoadMyOpenFiles)
+        Private Shadows Sub FillProperties(ByVal objectData As GartaNia.Fundamentals.Model.Nodes.File, ByVal dr As File_LoadMyOpenFiles)
 
             With objectData
                 .FileId = dr.Id
@@ -317,7 +317,7 @@ Namespace Model.Providers.Database
         ''' Unlike the own-files and department loaders, this one sets no TypeName, IsInFavourites
         ''' or LastUsed.
         ''' </summary>
-        Private Sub FillProperties(ByVal objectData As GartaNia.Fundamentals.Model.Nodes.File, ByVal dr As File_LoadOthersOpenFiles)
+        Private Shadows Sub FillProperties(ByVal objectData As GartaNia.Fundamentals.Model.Nodes.File, ByVal dr As File_LoadOthersOpenFiles)
             With objectData
                 .FileId = dr.Id
                 .Parent = dr.ParentId
@@ -398,7 +398,7 @@ Namespace Model.Providers.Database
         ''' Maps a row from File_LoadFilesByOrganizationalUnit. It sets the same fields as the
         ''' others-open-files mapping.
         ''' </summary>
-        Private Sub FillProperties(ByVal objectData As GartaNia.Fundamentals.Model.Nodes.File, ByVal dr As File_LoadFilesByOrganizationalUnit)
+        Private Shadows Sub FillProperties(ByVal objectData As GartaNia.Fundamentals.Model.Nodes.File, ByVal dr As File_LoadFilesByOrganizationalUnit)
             With objectData
                 .FileId = dr.Id
                 .Parent = dr.ParentId
@@ -477,7 +477,7 @@ Namespace Model.Providers.Database
         ''' Maps a row from File_LoadDepartmentFiles. It sets the same fields as the own-open-files
         ''' mapping.
         ''' </summary>
-        Private Sub FillProperties(ByVal objectData As GartaNia.Fundamentals.Model.Nodes.File, ByVal dr As File_LoadDepartmentFiles)
+        Private Shadows Sub FillProperties(ByVal objectData As GartaNia.Fundamentals.Model.Nodes.File, ByVal dr As File_LoadDepartmentFiles)
             With objectData
                 .FileId = dr.Id
                 .Parent = dr.ParentId
@@ -746,7 +746,7 @@ Namespace Model.Providers.Database
                         ' A view-properties log entry is written only when a file was found and
                         ' the caller did not pass logViewProperties = False.
                         If logViewProperties Then
-                            LogEntry.Log(DatabaseProvider, objectData.Id, TableId.File, DatabaseProvider.UserId, LogEntry.ActionType.ViewProperties, "", "", 0)
+                            LogEntry.Log(DatabaseProvider, objectData.Id, TableId.File, DatabaseProvider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.ViewProperties, "", "", 0)
                         End If
                     End If
                 End If

@@ -511,7 +511,7 @@ Namespace Model.Providers.Database
                 ''' both come from the same description column. Offline, synchronization, permission
                 ''' and license related fields are left at their defaults.
                 ''' </summary>
-                Private Sub FillProperties(ByVal ObjectData As Fundamentals.Model.File, ByVal dr As File_GetFilesByNumber)
+                Private Shadows Sub FillProperties(ByVal ObjectData As Fundamentals.Model.File, ByVal dr As File_GetFilesByNumber)
                         ObjectData.Id = dr.FileID
                         ObjectData.OUId = dr.OUId
                         ObjectData.ParentFileId = dr.RefFileId
@@ -570,7 +570,7 @@ Namespace Model.Providers.Database
                                                 ' request and only after the row has been read, so a
                                                 ' failed or empty lookup never logs a view.
                                                 If logAction Then
-                                                        LogEntry.Log(DatabaseProvider, objectData.Id, TableId.File_, DatabaseProvider.UserId, LogEntry.ActionType.ViewProperties)
+                                                        LogEntry.Log(DatabaseProvider, objectData.Id, TableId.File_, DatabaseProvider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.ViewProperties)
                                                 End If
                                         End If
 
@@ -603,7 +603,7 @@ Namespace Model.Providers.Database
                 ''' display name is taken from that same object, so the name fields and the user
                 ''' objects always agree.
                 ''' </summary>
-                Private Sub FillProperties(ByVal ObjectData As Fundamentals.Model.File, ByVal dr As FileLoadById)
+                Private Shadows Sub FillProperties(ByVal ObjectData As Fundamentals.Model.File, ByVal dr As FileLoadById)
                         With ObjectData
                                 .Id = dr.FileID
                                 .OUId = dr.OUId
@@ -931,7 +931,7 @@ Namespace Model.Providers.Database
                                 logEntryData += GetMoveLogString(oldLocation, newLocation, DatabaseProvider, "Location")
                         End If
 
-                        LogEntry.Log(DatabaseProvider, moveFileId, TableId.File_, DatabaseProvider.UserId, LogEntry.ActionType.Move, , logEntryData)
+                        LogEntry.Log(DatabaseProvider, moveFileId, TableId.File_, DatabaseProvider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.Move, , logEntryData)
                 End Sub
 
 
@@ -989,7 +989,7 @@ Namespace Model.Providers.Database
                 ''' from the description column; Description and all fields after ColumnView stay at
                 ''' their defaults.
                 ''' </summary>
-                Private Sub FillProperties(ByVal ObjectData As Fundamentals.Model.File, ByVal dr As File_LoadFilesByPartOfNumber)
+                Private Shadows Sub FillProperties(ByVal ObjectData As Fundamentals.Model.File, ByVal dr As File_LoadFilesByPartOfNumber)
                         ObjectData.Id = dr.FileID
                         ObjectData.OUId = dr.OUId
                         ObjectData.ParentFileId = dr.RefFileId

@@ -449,7 +449,7 @@ Namespace Model.Providers.Database
         ''' The enum is passed as its integer value. The procedure decides which statuses lose the
         ''' unique property.
         ''' </summary>
-        Public Overrides Sub ResetUniqueStatus(ByVal fileStatusPropertyId As FileStatusProperty)
+        Public Overrides Sub ResetUniqueStatus(ByVal fileStatusPropertyId As GartaNia.Fundamentals.Enums.FileStatusProperty)
 
             Dim con As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
             Dim com As New SqlClient.SqlCommand("FileStatus_ResetUniqueStatus", con)

@@ -104,7 +104,7 @@ Public Class License
 	''' <summary>
 	''' Returns Nothing when License_LoadById yields no row. Only the first row is read.
 	''' </summary>
-	Public Overrides Function LoadById(ByVal licenseId As Integer) As LicenseManager.License
+	Public Overrides Function LoadById(ByVal licenseId As Integer) As GartaNia.Fundamentals.Model.LicenseManager.License
 
 		Dim objectData As LicenseManager.License
 		Dim dr As LicenseLoadById
@@ -137,7 +137,7 @@ Public Class License
 	''' LicenseLoadByInstallationId, so a new column has to be added to both overloads and to both
 	''' wrapper classes.
 	''' </summary>
-	Private Sub FillProperties(ByVal ObjectData As LicenseManager.License, ByVal dr As LicenseLoadById)
+	Private Sub FillProperties(ByVal ObjectData As GartaNia.Fundamentals.Model.LicenseManager.License, ByVal dr As LicenseLoadById)
 
 		ObjectData.LicenseId = dr.ID
 		ObjectData.InstallationId = dr.InstallationId
@@ -175,7 +175,7 @@ Public Class License
 	''' <summary>
 	''' Returns an empty list, not Nothing, when the installation has no licences.
 	''' </summary>
-	Public Overrides Function LoadByInstallationId(ByVal installationId As Integer) As GartaNiaObjectList(Of LicenseManager.License)
+	Public Overrides Function LoadByInstallationId(ByVal installationId As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.License)
 
 		Dim result As GartaNiaObjectList(Of LicenseManager.License) = New GartaNiaObjectList(Of LicenseManager.License)()
 		Dim objectData As LicenseManager.License
@@ -204,7 +204,7 @@ Public Class License
 	''' Same mapping as the LicenseLoadById overload. The two are kept as separate overloads because
 	''' the wrapper types differ.
 	''' </summary>
-	Private Sub FillProperties(ByVal ObjectData As LicenseManager.License, ByVal dr As LicenseLoadByInstallationId)
+	Private Sub FillProperties(ByVal ObjectData As GartaNia.Fundamentals.Model.LicenseManager.License, ByVal dr As LicenseLoadByInstallationId)
 
 		ObjectData.LicenseId = dr.ID
 		ObjectData.InstallationId = dr.InstallationId
@@ -241,7 +241,7 @@ Public Class License
 	''' The installation's licence key is always refreshed afterwards, whether or not the licence is
 	''' active.
 	''' </summary>
-	Public Overrides Function Save(ByVal license As LicenseManager.License) As Integer
+	Public Overrides Function Save(ByVal license As GartaNia.Fundamentals.Model.LicenseManager.License) As Integer
 
 		Dim conn As SqlConnection = New SqlConnection(DatabaseProvider.ConnectionString)
 		Dim cmd As SqlCommand = New SqlCommand("License_Save", conn)

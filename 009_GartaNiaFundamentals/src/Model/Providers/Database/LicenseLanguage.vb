@@ -64,7 +64,7 @@ Public Class LicenseLanguage
 	''' <summary>
 	''' Returns Nothing when no row comes back.
 	''' </summary>
-	Public Overrides Function LoadByLicenseIdLanguage(ByVal licenseId As Integer, ByVal language As Languages) As LicenseManager.LicenseLanguage
+	Public Overrides Function LoadByLicenseIdLanguage(ByVal licenseId As Integer, ByVal language As Languages) As GartaNia.Fundamentals.Model.LicenseManager.LicenseLanguage
 
 		Dim objectData As LicenseManager.LicenseLanguage
 		Dim dr As LicenseLanguageLoadByLicenseIdLanguage
@@ -91,7 +91,7 @@ Public Class LicenseLanguage
 
 	End Function
 
-	Private Sub FillProperties(ByVal objectData As LicenseManager.LicenseLanguage, ByVal dr As LicenseLanguageLoadByLicenseIdLanguage)
+	Private Sub FillProperties(ByVal objectData As GartaNia.Fundamentals.Model.LicenseManager.LicenseLanguage, ByVal dr As LicenseLanguageLoadByLicenseIdLanguage)
 		objectData.LicenseId = dr.LicenseId
 		' CType does not check that the integer is a defined Languages member, so an unknown
 		' stored value passes through as a bare number.
@@ -111,7 +111,7 @@ Public Class LicenseLanguage
 	''' <summary>
 	''' Returns an empty list, not Nothing, when the licence has no languages.
 	''' </summary>
-	Public Overrides Function LoadByLicenseId(ByVal licenseId As Integer) As GartaNiaObjectList(Of LicenseManager.LicenseLanguage)
+	Public Overrides Function LoadByLicenseId(ByVal licenseId As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.LicenseLanguage)
 
 		Dim result As GartaNiaObjectList(Of LicenseManager.LicenseLanguage) = New GartaNiaObjectList(Of LicenseManager.LicenseLanguage)()
 		Dim objectData As LicenseManager.LicenseLanguage
@@ -138,7 +138,7 @@ Public Class LicenseLanguage
 	''' <summary>
 	''' Same mapping as the other FillProperties overload. Keep the two in sync.
 	''' </summary>
-	Private Sub FillProperties(ByVal objectData As LicenseManager.LicenseLanguage, ByVal dr As LicenseLanguageLoadByLicenseId)
+	Private Sub FillProperties(ByVal objectData As GartaNia.Fundamentals.Model.LicenseManager.LicenseLanguage, ByVal dr As LicenseLanguageLoadByLicenseId)
 		objectData.LicenseId = dr.LicenseId
 		objectData.Language = CType(dr.Language, Languages)
 	End Sub
@@ -158,7 +158,7 @@ Public Class LicenseLanguage
 	''' The licence is reloaded while this method's own connection is still open, so a second
 	''' connection is used at the same time.
 	''' </summary>
-	Public Overrides Sub Save(ByVal licenseLanguage As LicenseManager.LicenseLanguage)
+	Public Overrides Sub Save(ByVal licenseLanguage As GartaNia.Fundamentals.Model.LicenseManager.LicenseLanguage)
 
 		Dim conn As SqlConnection = New SqlConnection(DatabaseProvider.ConnectionString)
 		Dim cmd As SqlCommand = New SqlCommand("LicenseLanguage_Save", conn)
@@ -186,7 +186,7 @@ Public Class LicenseLanguage
 	''' A Nothing or empty list is a no-op. Each entry runs its own Save, including the licence-key
 	''' refresh.
 	''' </summary>
-	Public Overrides Sub SaveList(ByVal licenseLanguageList As GartaNiaObjectList(Of LicenseManager.LicenseLanguage))
+	Public Overrides Sub SaveList(ByVal licenseLanguageList As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.LicenseLanguage))
 
 		If Not (licenseLanguageList Is Nothing OrElse licenseLanguageList.Count = 0) Then
 

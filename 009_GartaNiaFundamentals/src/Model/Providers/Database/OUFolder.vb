@@ -190,7 +190,7 @@ Namespace Model.Providers.Database
                                 oUFolderId,
                                 Enums.TableId.OUFolder,
                                 DatabaseProvider.UserId,
-                                LogEntry.ActionType.Move,
+                                GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.Move,
                                 String.Empty,
                                 logEntryData,
                                 0)

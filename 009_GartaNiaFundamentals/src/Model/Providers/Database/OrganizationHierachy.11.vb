@@ -222,7 +222,7 @@ Namespace Model.Providers.Database
         ''' Maps one search row to a Document. The UserInformation.LoadById calls below run once for
         ''' every row that is read.
         ''' </summary>
-        Private Sub FillProperties(ObjectData As Organization.Document, dr As PerformSearch_Wrapper)
+        Private Overloads Sub FillProperties(ObjectData As Organization.Document, dr As PerformSearch_Wrapper)
             With ObjectData
                 .Id = dr.recordid
                 .ParentId = dr.parentid
@@ -355,7 +355,7 @@ Namespace Model.Providers.Database
         ''' <summary>
         ''' Maps one search row to a File.
         ''' </summary>
-        Private Sub FillProperties(ObjectData As Organization.File, dr As PerformSearch_Wrapper)
+        Private Overloads Sub FillProperties(ObjectData As Organization.File, dr As PerformSearch_Wrapper)
             ' Convert DataRow to condensed information object
             With ObjectData
                 .Id = dr.recordid
@@ -420,7 +420,7 @@ Namespace Model.Providers.Database
         ''' Fills a file reached through a shortcut, so Type is FileShortcut rather than File.
         ''' ShortCutParentId and ParentId are read from different columns.
         ''' </summary>
-        Private Sub FillProperties(ObjectData As Organization.File, dr As OrganizationHierachy_LoadFileShortCutsByParent, numericSorting As Boolean)
+        Private Overloads Sub FillProperties(ObjectData As Organization.File, dr As OrganizationHierachy_LoadFileShortCutsByParent, numericSorting As Boolean)
             ' Convert DataRow to condensed information object
             With ObjectData
                 .Id = dr.FileID
@@ -498,7 +498,7 @@ Namespace Model.Providers.Database
         ''' Fills a file loaded under a parent for the tree view. Only this variant passes
         ''' fileNamePatternSetting to the name formatter.
         ''' </summary>
-        Private Sub FillProperties(ObjectData As Organization.File, dr As OrganizationHierachy_LoadFilesByParent, numericSorting As Boolean, fileNamePatternSetting As String, parentType As NodeType)
+        Private Overloads Sub FillProperties(ObjectData As Organization.File, dr As OrganizationHierachy_LoadFilesByParent, numericSorting As Boolean, fileNamePatternSetting As String, parentType As NodeType)
             ' Convert DataRow to condensed information object
             With ObjectData
                 .Id = dr.FileID
@@ -586,7 +586,7 @@ Namespace Model.Providers.Database
         ''' <summary>
         ''' Fills a file for the automatic discarding view.
         ''' </summary>
-        Private Sub FillProperties(ObjectData As File, dr As OrganizationHierachy_LoadAutomaticDiscardingArchieveFilesByParent)
+        Private Overloads Sub FillProperties(ObjectData As File, dr As OrganizationHierachy_LoadAutomaticDiscardingArchieveFilesByParent)
             With ObjectData
                 .Id = dr.FileID
                 .FileId = dr.FileFileID

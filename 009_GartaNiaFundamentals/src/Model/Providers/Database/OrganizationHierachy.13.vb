@@ -11,7 +11,7 @@ Namespace Model.Providers.Database
     ''' Fills a document from an agenda-item-by-parent row; the agenda-item-by-meeting overload does
     ''' the same mapping, so changes must be made in both.
     ''' </summary>
-    Private Sub FillProperties(ByVal ObjectData As Fundamentals.Model.HierachyItems.Organization.Document, ByVal dr As Database.OrganizationHierachy.OrganizationHierachy_LoadAgendaItemsByParent)
+    Private Overloads Sub FillProperties(ByVal ObjectData As Fundamentals.Model.HierachyItems.Organization.Document, ByVal dr As Database.OrganizationHierachy.OrganizationHierachy_LoadAgendaItemsByParent)
       With ObjectData
         .Id = dr.DocumentId
         .ParentId = dr.RefNodeId
@@ -110,7 +110,7 @@ Namespace Model.Providers.Database
     ''' <summary>
     ''' Same mapping as the agenda-item-by-parent overload; keep both in step.
     ''' </summary>
-    Private Sub FillProperties(ByVal ObjectData As Fundamentals.Model.HierachyItems.Organization.Document, ByVal dr As Database.OrganizationHierachy.OrganizationHierachy_LoadAgendaItemsByMeeting)
+    Private Overloads Sub FillProperties(ByVal ObjectData As Fundamentals.Model.HierachyItems.Organization.Document, ByVal dr As Database.OrganizationHierachy.OrganizationHierachy_LoadAgendaItemsByMeeting)
       With ObjectData
         .Id = dr.DocumentId
         .ParentId = dr.RefNodeId
@@ -242,7 +242,7 @@ Namespace Model.Providers.Database
       Return False
     End Function
 
-    Private Sub FillProperties(ByVal ObjectData As HierachyItems.Organization.EmailGroup, ByVal dr As Database.OrganizationHierachy.OrganizationHierachy_LoadEmailGroupsByParent, ByVal emailGroupType As Enums.EmailGroupType)
+    Private Overloads Sub FillProperties(ByVal ObjectData As HierachyItems.Organization.EmailGroup, ByVal dr As Database.OrganizationHierachy.OrganizationHierachy_LoadEmailGroupsByParent, ByVal emailGroupType As Enums.EmailGroupType)
       With ObjectData
 
         ' For sent-date groupings the title holds a date that is turned into a period and its
@@ -268,7 +268,7 @@ Namespace Model.Providers.Database
     ''' <summary>
     ''' Fills an attachment row, which may be a shortcut and may be deleted.
     ''' </summary>
-    Private Sub FillProperties(ByVal ObjectData As Fundamentals.Model.HierachyItems.Organization.Document, ByVal dr As Database.OrganizationHierachy.OrganizationHierachy_LoadAttachmentsByParents)
+    Private Overloads Sub FillProperties(ByVal ObjectData As Fundamentals.Model.HierachyItems.Organization.Document, ByVal dr As Database.OrganizationHierachy.OrganizationHierachy_LoadAttachmentsByParents)
       With ObjectData
         .Id = dr.DocumentId
         .ParentId = dr.RefNodeId
@@ -437,7 +437,7 @@ Namespace Model.Providers.Database
     ''' <summary>
     ''' Fills a template found by title; templates have no offline state, so it is always NotSet.
     ''' </summary>
-    Private Sub FillProperties(ByVal ObjectData As Fundamentals.Model.HierachyItems.Organization.Document, ByVal dr As Database.OrganizationHierachy.OrganizationHierachy_LoadTemplatesByTitle)
+    Private Overloads Sub FillProperties(ByVal ObjectData As Fundamentals.Model.HierachyItems.Organization.Document, ByVal dr As Database.OrganizationHierachy.OrganizationHierachy_LoadTemplatesByTitle)
       With ObjectData
         .Id = dr.DocumentId
         .ParentId = dr.RefNodeId
@@ -536,7 +536,7 @@ Namespace Model.Providers.Database
     ''' Same as the template-by-title fill, but this row exposes its key as Id rather than
     ''' DocumentId.
     ''' </summary>
-    Private Sub FillProperties(ByVal ObjectData As Fundamentals.Model.HierachyItems.Organization.Document, ByVal dr As Database.OrganizationHierachy.OrganizationHierachy_LoadTemplatesByTitleAndRoot)
+    Private Overloads Sub FillProperties(ByVal ObjectData As Fundamentals.Model.HierachyItems.Organization.Document, ByVal dr As Database.OrganizationHierachy.OrganizationHierachy_LoadTemplatesByTitleAndRoot)
       With ObjectData
         .Id = dr.Id
         .ParentId = dr.RefNodeId

@@ -22,7 +22,7 @@ Namespace Model.Providers.Database
 		''' Copies template folder fields from the row onto the object. It sets the identity,
 		''' parent, title, type and description only.
 		''' </summary>
-		Private Sub FillProperties(ByVal ObjectData As Model.HierachyItems.Organization.TemplateFolder, ByVal dr As OrganizationHierachy.OrganizationHierachy_LoadTemplatesByTitleAndRoot)
+		Private Overloads Sub FillProperties(ByVal ObjectData As Model.HierachyItems.Organization.TemplateFolder, ByVal dr As OrganizationHierachy.OrganizationHierachy_LoadTemplatesByTitleAndRoot)
 			'Standard properties
 			ObjectData.Id = dr.Id
 			ObjectData.ParentId = dr.RefNodeId
@@ -38,7 +38,7 @@ Namespace Model.Providers.Database
 		''' Summary instead of their description. The item-count tag is only written when
 		''' fillItemCount is set.
 		''' </summary>
-		Private Sub FillProperties(ByVal ObjectData As Model.HierachyItems.Organization.Document, ByVal dr As OrganizationHierachy.OrganizationHierachy_LoadArchiveDocumentsByParent, ByVal fillItemCount As Boolean)
+		Private Overloads Sub FillProperties(ByVal ObjectData As Model.HierachyItems.Organization.Document, ByVal dr As OrganizationHierachy.OrganizationHierachy_LoadArchiveDocumentsByParent, ByVal fillItemCount As Boolean)
 			With ObjectData
 				'Standard properties
 				.Id = dr.DocumentId
@@ -192,7 +192,7 @@ Namespace Model.Providers.Database
 		''' Fills a folder from an automatic-discarding row. For discarded or conflicting folders,
 		''' Description holds a shortened path instead of the row's description.
 		''' </summary>
-		Private Sub FillProperties(ByVal ObjectData As Model.HierachyItems.Organization.FileFolder, ByVal dr As OrganizationHierachy.OrganizationHierachy_LoadAutomaticDiscardingArchieveFoldersByParent)
+		Private Overloads Sub FillProperties(ByVal ObjectData As Model.HierachyItems.Organization.FileFolder, ByVal dr As OrganizationHierachy.OrganizationHierachy_LoadAutomaticDiscardingArchieveFoldersByParent)
 			With ObjectData
 				'Standard properties
 				.Id = dr.FolderID
@@ -283,7 +283,7 @@ Namespace Model.Providers.Database
 		''' Fills a document from an automatic-discarding row. Summary may be set from the discarded
 		''' path and then replaced again by the deleted-location text further down.
 		''' </summary>
-		Private Sub FillProperties(ByVal ObjectData As Model.HierachyItems.Organization.Document, ByVal dr As OrganizationHierachy.OrganizationHierachy_LoadAutomaticDiscardingArchieveDocumentsByParent)
+		Private Overloads Sub FillProperties(ByVal ObjectData As Model.HierachyItems.Organization.Document, ByVal dr As OrganizationHierachy.OrganizationHierachy_LoadAutomaticDiscardingArchieveDocumentsByParent)
 			With ObjectData
 				'Standard properties
 				.Id = dr.DocumentId

@@ -27,7 +27,7 @@ Namespace Model.Providers.Database
         ''' File, 4 a FileFolder and 5 a Document. Any other NodeType leaves ObjectData as the
         ''' caller passed it.
         ''' </summary>
-        Private Sub FillProperties(ByRef ObjectData As HierarchyItem, dr As OrganizationHierachy_LoadAutomaticDiscardingArchieveItemsByParent, ByVal fillItemCount As Boolean)
+        Private Overloads Sub FillProperties(ByRef ObjectData As HierarchyItem, dr As OrganizationHierachy_LoadAutomaticDiscardingArchieveItemsByParent, ByVal fillItemCount As Boolean)
             If dr.NodeType = 3 Then
                 ObjectData = New File(DatabaseProvider)
 
@@ -330,7 +330,7 @@ Namespace Model.Providers.Database
         ''' Fills an existing Document from a template-archive row and does not create one. The id
         ''' comes from DocumentId, and the parent from RefNodeId and NodeType.
         ''' </summary>
-        Private Sub FillProperties(ObjectData As Document, dr As OrganizationHierachy_LoadTemplateArchiveDocumentsByParent)
+        Private Overloads Sub FillProperties(ObjectData As Document, dr As OrganizationHierachy_LoadTemplateArchiveDocumentsByParent)
             With ObjectData
                 .Id = dr.DocumentId
                 .ParentId = dr.RefNodeId
@@ -451,7 +451,7 @@ Namespace Model.Providers.Database
         ''' Fills an existing FileFolder from a folder-by-parent row and does not create one. The
         ''' parentType argument decides only whether Summary is set.
         ''' </summary>
-        Private Sub FillProperties(ObjectData As FileFolder, dr As OrganizationHierachy_LoadFileFoldersByParent, parentType As NodeType)
+        Private Overloads Sub FillProperties(ObjectData As FileFolder, dr As OrganizationHierachy_LoadFileFoldersByParent, parentType As NodeType)
             With ObjectData
                 .Id = dr.FolderID
                 .DisplayName = dr.Name

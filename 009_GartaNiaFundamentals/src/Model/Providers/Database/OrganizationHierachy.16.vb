@@ -15,7 +15,7 @@ Partial Public Class OrganizationHierachy
     ''' Fills a file folder from a search result row. The node type is always File, and TasksCount
     ''' is always 0.
     ''' </summary>
-    Private Sub FillProperties(ByVal ObjectData As HierachyItems.Organization.FileFolder, ByVal dr As PerformSearch_Wrapper)
+    Private Overloads Sub FillProperties(ByVal ObjectData As HierachyItems.Organization.FileFolder, ByVal dr As PerformSearch_Wrapper)
         With ObjectData
             .Id = dr.recordid
             .ParentId = dr.parentid
@@ -67,7 +67,7 @@ Partial Public Class OrganizationHierachy
         End With
     End Sub
 
-    Private Sub FillProperties(ByVal ObjectData As HierachyItems.Organization.OrganizationalUnitFolder, ByVal dr As PerformSearch_Wrapper)
+    Private Overloads Sub FillProperties(ByVal ObjectData As HierachyItems.Organization.OrganizationalUnitFolder, ByVal dr As PerformSearch_Wrapper)
         With ObjectData
             .Id = dr.recordid
             .ParentId = dr.parentid
@@ -93,7 +93,7 @@ Partial Public Class OrganizationHierachy
         End With
     End Sub
 
-    Private Sub FillProperties(ByVal ObjectData As HierachyItems.Organization.OrganizationalUnit, ByVal dr As OrganizationHierachy_LoadOUsByParent)
+    Private Overloads Sub FillProperties(ByVal ObjectData As HierachyItems.Organization.OrganizationalUnit, ByVal dr As OrganizationHierachy_LoadOUsByParent)
         With ObjectData
             .Id = dr.OUID
             .DisplayName = dr.Name
@@ -118,7 +118,7 @@ Partial Public Class OrganizationHierachy
         End With
     End Sub
 
-    Private Sub FillProperties(ByVal ObjectData As HierachyItems.Organization.OrganizationalUnitFolder, ByVal dr As OrganizationHierachy_LoadOUFoldersByParent)
+    Private Overloads Sub FillProperties(ByVal ObjectData As HierachyItems.Organization.OrganizationalUnitFolder, ByVal dr As OrganizationHierachy_LoadOUFoldersByParent)
         With ObjectData
             .Id = dr.FolderID
             .DisplayName = dr.Name
@@ -143,7 +143,7 @@ Partial Public Class OrganizationHierachy
         End With
     End Sub
 
-    Private Sub FillProperties(ByVal ObjectData As HierachyItems.Organization.FormFolder, ByVal dr As OrganizationHierachy_LoadFormFoldersByParent)
+    Private Overloads Sub FillProperties(ByVal ObjectData As HierachyItems.Organization.FormFolder, ByVal dr As OrganizationHierachy_LoadFormFoldersByParent)
         With ObjectData
             .Id = dr.FormFolderID
             .DisplayName = dr.Name
@@ -165,7 +165,7 @@ Partial Public Class OrganizationHierachy
         End With
     End Sub
 
-    Private Sub FillProperties(ByVal ObjectData As HierachyItems.Organization.FormData, ByVal dr As OrganizationHierachy_LoadFormDatasByParent)
+    Private Overloads Sub FillProperties(ByVal ObjectData As HierachyItems.Organization.FormData, ByVal dr As OrganizationHierachy_LoadFormDatasByParent)
         With ObjectData
             .Id = dr.FormDataId
             .DisplayName = dr.Name
@@ -186,7 +186,7 @@ Partial Public Class OrganizationHierachy
         End With
     End Sub
 
-    Private Sub FillProperties(ByVal ObjectData As HierachyItems.Organization.Contact, ByVal dr As OrganizationHierachy_LoadContactsByParent)
+    Private Overloads Sub FillProperties(ByVal ObjectData As HierachyItems.Organization.Contact, ByVal dr As OrganizationHierachy_LoadContactsByParent)
         With ObjectData
             .Id = dr.ContactId
             .DisplayName = dr.DisplayName
@@ -204,7 +204,7 @@ Partial Public Class OrganizationHierachy
         End With
     End Sub
 
-    Private Sub FillProperties(ByVal ObjectData As HierachyItems.Organization.SavedSearch, ByVal dr As OrganizationHierachy_LoadSavedSearchesByParent)
+    Private Overloads Sub FillProperties(ByVal ObjectData As HierachyItems.Organization.SavedSearch, ByVal dr As OrganizationHierachy_LoadSavedSearchesByParent)
         With ObjectData
             .Id = dr.SearchCriteriaId
             .DisplayName = dr.Name
@@ -224,7 +224,7 @@ Partial Public Class OrganizationHierachy
     ''' Fills a document from an offline-documents row, including deleted-location handling and the
     ''' choice of usage type.
     ''' </summary>
-    Private Sub FillProperties(ByVal ObjectData As HierachyItems.Organization.Document, ByVal dr As OrganizationHierachy_LoadOfflineDocuments)
+    Private Overloads Sub FillProperties(ByVal ObjectData As HierachyItems.Organization.Document, ByVal dr As OrganizationHierachy_LoadOfflineDocuments)
         With ObjectData
             .Id = dr.DocumentId
             .ParentId = dr.RefNodeId
@@ -364,7 +364,7 @@ Partial Public Class OrganizationHierachy
     ''' Fills a document from a daily-mail row. It also builds the document path and the recipient
     ''' strings for users and groups.
     ''' </summary>
-    Private Sub FillProperties(ByVal ObjectData As HierachyItems.Organization.Document, ByVal dr As OrganizationHierachy_LoadDailyMail)
+    Private Overloads Sub FillProperties(ByVal ObjectData As HierachyItems.Organization.Document, ByVal dr As OrganizationHierachy_LoadDailyMail)
         With ObjectData
             .Id = dr.DocumentId
             .ParentId = dr.RefNodeId

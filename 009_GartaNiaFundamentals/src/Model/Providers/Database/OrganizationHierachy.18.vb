@@ -270,7 +270,7 @@ Namespace Model.Providers.Database
             Return tempList
         End Function
 
-        Private Sub FillProperties(ByVal ObjectData As Document, ByVal dr As OrganizationHierachy_LoadFavouriteTemplates)
+        Private Overloads Sub FillProperties(ByVal ObjectData As Document, ByVal dr As OrganizationHierachy_LoadFavouriteTemplates)
             With ObjectData
                 .Id = dr.DocumentId
                 ' Favourite templates are not read from a tree node, so every item gets the same
@@ -363,7 +363,7 @@ Namespace Model.Providers.Database
             Return tempList
         End Function
 
-        Private Sub FillProperties(ByVal ObjectData As Document, ByVal dr As OrganizationHierachy_LoadFavouritePhraseLibraryTemplates)
+        Private Overloads Sub FillProperties(ByVal ObjectData As Document, ByVal dr As OrganizationHierachy_LoadFavouritePhraseLibraryTemplates)
             With ObjectData
                 .Id = dr.DocumentId
                 .ParentId = dr.RefNodeId
@@ -478,7 +478,7 @@ Namespace Model.Providers.Database
         ''' Deleted rows get their deletion details and a location summary. FileId decides between
         ''' template and document usage.
         ''' </summary>
-        Private Sub FillProperties(ByVal ObjectData As Document, ByVal dr As OrganizationHierachy_LoadTemplatesByParent)
+        Private Overloads Sub FillProperties(ByVal ObjectData As Document, ByVal dr As OrganizationHierachy_LoadTemplatesByParent)
             With ObjectData
                 .Id = dr.DocumentId
                 .ParentId = dr.RefNodeId

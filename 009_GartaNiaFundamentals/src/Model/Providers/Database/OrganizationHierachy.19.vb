@@ -75,7 +75,7 @@ Namespace Model.Providers.Database
     ''' Maps one alert row onto a Document. Several steps below overwrite earlier values, so their
     ''' order matters.
     ''' </summary>
-    Private Sub FillProperties(ByVal ObjectData As Document, ByVal dr As OrganizationHierachy.OrganizationHierachy_LoadDocumentAlerts)
+    Private Overloads Sub FillProperties(ByVal ObjectData As Document, ByVal dr As OrganizationHierachy.OrganizationHierachy_LoadDocumentAlerts)
       With ObjectData
 
         .Id = dr.DocumentId
@@ -265,7 +265,7 @@ Namespace Model.Providers.Database
     ''' <summary>
     ''' Maps one file alert row onto a File.
     ''' </summary>
-    Private Sub FillProperties(ByVal ObjectData As File, ByVal dr As OrganizationHierachy.OrganizationHierachy_LoadFilesAlerts)
+    Private Overloads Sub FillProperties(ByVal ObjectData As File, ByVal dr As OrganizationHierachy.OrganizationHierachy_LoadFilesAlerts)
 
       With ObjectData
 
@@ -415,7 +415,7 @@ Namespace Model.Providers.Database
     ''' Computes custom column values for an organizational unit and replaces its CustomColumns with
     ''' clones that carry those values.
     ''' </summary>
-    Private Sub FillCustomColumnProperties(ByVal OU As OrganizationalUnit, columns As GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor), ByVal fieldNameType As Dictionary(Of String, Enums.Designer.BaseFieldType), ByVal dateFormat As String, ByVal timeFormat As String, ByVal explorerViewRowCount As Integer, ByVal localOffsetHoursSummer As Integer, ByVal localOffsetHoursWinter As Integer)
+    Private Overloads Sub FillCustomColumnProperties(ByVal OU As OrganizationalUnit, columns As GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor), ByVal fieldNameType As Dictionary(Of String, Enums.Designer.BaseFieldType), ByVal dateFormat As String, ByVal timeFormat As String, ByVal explorerViewRowCount As Integer, ByVal localOffsetHoursSummer As Integer, ByVal localOffsetHoursWinter As Integer)
 
       If columns IsNot Nothing Then
         Dim explorerColumnDescriptorResponse As New GartaNiaDictionary(Of Integer, String)
@@ -456,7 +456,7 @@ Namespace Model.Providers.Database
     ''' <summary>
     ''' Same logic as the organizational unit overload, applied to a folder. Keep the two in step.
     ''' </summary>
-    Private Sub FillCustomColumnProperties(ByVal OUFolder As OrganizationalUnitFolder, columns As GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor), ByVal fieldNameType As Dictionary(Of String, Enums.Designer.BaseFieldType), ByVal dateFormat As String, ByVal timeFormat As String, ByVal explorerViewRowCount As Integer, ByVal localOffsetHoursSummer As Integer, ByVal localOffsetHoursWinter As Integer)
+    Private Overloads Sub FillCustomColumnProperties(ByVal OUFolder As OrganizationalUnitFolder, columns As GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor), ByVal fieldNameType As Dictionary(Of String, Enums.Designer.BaseFieldType), ByVal dateFormat As String, ByVal timeFormat As String, ByVal explorerViewRowCount As Integer, ByVal localOffsetHoursSummer As Integer, ByVal localOffsetHoursWinter As Integer)
 
       If columns IsNot Nothing Then
         Dim explorerColumnDescriptorResponse As New GartaNiaDictionary(Of Integer, String)

@@ -473,7 +473,7 @@ Namespace Model.Providers.Database
             Return _result
         End Function
 
-        Private Sub FillProperties(item As GartaNia.Fundamentals.Model.HierachyItems.Organization.Document, dr As OrganizationHierachy_LoadSharedToOneDriveDocuments)
+        Private Overloads Sub FillProperties(item As GartaNia.Fundamentals.Model.HierachyItems.Organization.Document, dr As OrganizationHierachy_LoadSharedToOneDriveDocuments)
 
             With item
 

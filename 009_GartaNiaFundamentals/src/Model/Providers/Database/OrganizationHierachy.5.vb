@@ -69,7 +69,7 @@ Namespace Model.Providers.Database
                                                  emailConversationToExpand As String,
                                                  isPagingMode As Boolean,
                                                  sortingColumns As GartaNiaObjectList(Of ExplorerColumnDescriptor),
-                                                 metaFieldList As GartaNiaObjectList(Of Field),
+                                                 metaFieldList As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field),
                                                  builtInFieldList As GartaNiaObjectList(Of BuiltInField))
 
             ' The output order is built here: each group row is followed by its emails or

@@ -179,7 +179,7 @@ Namespace Model.Providers.Database
         End Function
 
 
-        Private Sub FillProperties(ByVal ObjectData As HierachyItems.Organization.Document, ByVal dr As LoadDailyMailAttachments)
+        Private Overloads Sub FillProperties(ByVal ObjectData As HierachyItems.Organization.Document, ByVal dr As LoadDailyMailAttachments)
             With ObjectData
                 .Id = dr.DocumentId
                 ' In the daily mail path the caller later replaces this with the requested parent.
@@ -343,7 +343,7 @@ Namespace Model.Providers.Database
         ''' lookups. CheckedOutTo, OfflineState, Path, IsJournalized and the daily mail strings are
         ''' not set, and DocumentUsageType always stays Document.
         ''' </summary>
-        Private Sub FillProperties(ByRef objectData As HierachyItems.Organization.Document, ByVal dr As LoadAgendaAttachments)
+        Private Overloads Sub FillProperties(ByRef objectData As HierachyItems.Organization.Document, ByVal dr As LoadAgendaAttachments)
             With objectData
                 .Id = dr.DocumentId
                 .ParentId = dr.RefNodeId
@@ -469,7 +469,7 @@ Namespace Model.Providers.Database
             Return result
         End Function
 
-        Private Sub FillProperties(ByVal ObjectData As HierachyItems.Organization.Document, ByVal dr As SelectDocumentsByJournalId)
+        Private Overloads Sub FillProperties(ByVal ObjectData As HierachyItems.Organization.Document, ByVal dr As SelectDocumentsByJournalId)
             With ObjectData
                 .Id = dr.DocumentId
                 .ParentId = dr.RefNodeId 'e.g. 4711
@@ -530,7 +530,7 @@ Namespace Model.Providers.Database
                 .IsPublishedOnExternalSite = dr.IsPublishedOnExternalSite
             End With
         End Sub
-        Private Sub FillProperties(ByVal ObjectData As HierachyItems.Organization.File, ByVal dr As SelectFilesByJournalId)
+        Private Overloads Sub FillProperties(ByVal ObjectData As HierachyItems.Organization.File, ByVal dr As SelectFilesByJournalId)
             With ObjectData
                 .Id = dr.FileID 'e.g. 4711
                 .ParentId = dr.RefNodeId 'e.g. 4711
@@ -564,7 +564,7 @@ Namespace Model.Providers.Database
                 .Locked = dr.Locked
             End With
         End Sub
-        Private Sub FillProperties(ByVal ObjectData As HierachyItems.Taxonomy.Item, ByVal dr As SelectJournalItemsNyJournalId)
+        Private Overloads Sub FillProperties(ByVal ObjectData As HierachyItems.Taxonomy.Item, ByVal dr As SelectJournalItemsNyJournalId)
 
             With ObjectData
                 .Id = dr.JournalId

@@ -982,7 +982,7 @@ Namespace Model.Providers.Database
                 Dim entryData = GetDifferencesFromPartsPickers(parentParts, doc.Parts(False, False, False), applicationName, sourceId)
                 ' logAction is honoured only for documents; every other object type always logs.
                 If logAction Then
-                    LogPartChanges(entryData, entryDataId, doc.Id, doc.TableIdForLogging, Log.LogEntry.ActionType.EditProperties, logEntryId, userId)
+                    LogPartChanges(entryData, entryDataId, doc.Id, doc.TableIdForLogging, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.EditProperties, logEntryId, userId)
                 End If
                 ' The parent file's parts are handed down so that deselecting a virtual company on
                 ' the document does not delete an address-book contact the file still uses.
@@ -1003,7 +1003,7 @@ Namespace Model.Providers.Database
                 Dim parentParts = DatabaseProvider.Part.LoadByParent(recordId:=file.Id, tableId:=Enums.TableId.Files, loadAllData:=False, loadContactData:=False)
                 Dim currParts = file.Parts(False)
                 Dim entryData = GetDifferencesFromPartsPickers(parentParts, currParts, applicationName, sourceId)
-                LogPartChanges(entryData, entryDataId, file.Id, Enums.TableId.Files, Log.LogEntry.ActionType.EditProperties, logEntryId, userId)
+                LogPartChanges(entryData, entryDataId, file.Id, Enums.TableId.Files, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.EditProperties, logEntryId, userId)
                 ' Files pass Nothing as parentParts, so a virtual company removed from a file is
                 ' also removed from the address book.
                 SaveList(file.Id, Enums.TableId.Files, currParts, parentParts, Nothing, saveVirtualCompany)
@@ -1016,7 +1016,7 @@ Namespace Model.Providers.Database
                 Dim contact As AddressBook.Contact = CType([object], AddressBook.Contact)
                 Dim parentParts = DatabaseProvider.Part.LoadByParent(recordId:=contact.ContactId, tableId:=Enums.TableId.Contact, loadAllData:=False, loadContactData:=False)
                 Dim entryData = GetDifferencesFromPartsPickers(parentParts, contact.Parts(False), String.Empty, 0)
-                LogPartChanges(entryData, entryDataId, contact.ContactId, Enums.TableId.Contact, Log.LogEntry.ActionType.EditProperties, logEntryId, userId)
+                LogPartChanges(entryData, entryDataId, contact.ContactId, Enums.TableId.Contact, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.EditProperties, logEntryId, userId)
                 ' The public overload reloads the stored parts itself, so the list loaded above
                 ' for the diff is loaded a second time.
                 SaveList(contact.ContactId, Enums.TableId.Contact, contact.Parts(False))
@@ -1024,13 +1024,13 @@ Namespace Model.Providers.Database
                 Dim usr As GartaNia.Fundamentals.Model.Users.User = CType([object], GartaNia.Fundamentals.Model.Users.User)
                 Dim parentParts = DatabaseProvider.Part.LoadByParent(recordId:=usr.UserId, tableId:=Enums.TableId.Users, loadAllData:=False, loadContactData:=False)
                 Dim entryData = GetDifferencesFromPartsPickers(parentParts, usr.Parts(False), String.Empty, 0)
-                LogPartChanges(entryData, entryDataId, usr.UserId, Enums.TableId.Users, Log.LogEntry.ActionType.EditProperties, logEntryId, userId)
+                LogPartChanges(entryData, entryDataId, usr.UserId, Enums.TableId.Users, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.EditProperties, logEntryId, userId)
                 SaveList(usr.UserId, Enums.TableId.Users, usr.Parts(False))
             ElseIf TypeOf [object] Is Notification.TaskNotification Then
                 Dim task As Notification.TaskNotification = CType([object], Notification.TaskNotification)
                 Dim parentParts = DatabaseProvider.Part.LoadByParent(recordId:=task.NotificationId, tableId:=Enums.TableId.TaskNotifications, loadAllData:=False, loadContactData:=False)
                 Dim entryData = GetDifferencesFromPartsPickers(parentParts, task.Parts(False), applicationName, sourceId)
-                LogPartChanges(entryData, entryDataId, task.NotificationId, Enums.TableId.TaskNotifications, Log.LogEntry.ActionType.EditProperties, logEntryId, userId)
+                LogPartChanges(entryData, entryDataId, task.NotificationId, Enums.TableId.TaskNotifications, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.EditProperties, logEntryId, userId)
                 SaveList(task.NotificationId, Enums.TableId.TaskNotifications, task.Parts(False))
             End If
         End Sub
@@ -1049,7 +1049,7 @@ Namespace Model.Providers.Database
         ''' and the new id is written back through entryDataId. Otherwise a new log entry is created
         ''' for the record. Integer.MinValue as userId means the provider's current user.
         ''' </summary>
-        Private Sub LogPartChanges(entryData As String, ByRef entryDataId As Integer, recordId As Integer, tableId As Enums.TableId, actionId As Log.LogEntry.ActionType, logEntryId As Integer, userId As Integer)
+        Private Sub LogPartChanges(entryData As String, ByRef entryDataId As Integer, recordId As Integer, tableId As Enums.TableId, actionId As GartaNia.Fundamentals.Model.Log.LogEntry.ActionType, logEntryId As Integer, userId As Integer)
             If entryData <> "" Then
 
                 If entryDataId > 0 Then

@@ -19,7 +19,7 @@ Namespace Model.Providers.Database
     ''' Returns an empty list when the procedure yields no rows. The reader was opened with
     ''' CloseConnection, so closing it in Finally also closes its connection.
     ''' </summary>
-    Public Overrides Function LoadLog(ByVal searchQuery As SearchQuery) As GartaNiaObjectList(Of Fundamentals.Model.SearchLogItem)
+    Public Overrides Function LoadLog(ByVal searchQuery As GartaNia.Fundamentals.Model.Log.SearchQuery) As GartaNiaObjectList(Of Fundamentals.Model.SearchLogItem)
       Dim coll As New GartaNia.Fundamentals.Model.GartaNiaObjectList(Of GartaNia.Fundamentals.Model.SearchLogItem)
       Dim dr As SearchLogItemLoadLog = Nothing
       Try

@@ -26,7 +26,7 @@ Namespace Model.Providers.Database
     ''' Returns one entry per row the procedure yields. When the setting has no history, the list is
     ''' empty rather than Nothing.
     ''' </summary>
-    Public Overrides Function LoadBySettingId(ByVal settingId As Exp.SettingEnum) As GartaNiaObjectList(Of Exp.SettingLog)
+    Public Overrides Function LoadBySettingId(ByVal settingId As GartaNia.Fundamentals.Model.Setting.SettingEnum) As GartaNiaObjectList(Of Exp.SettingLog)
       Dim dr As SettingLog_LoadBySettingId = Nothing
       Dim ReturnList As New GartaNiaObjectList(Of Exp.SettingLog)
 
@@ -61,9 +61,9 @@ Namespace Model.Providers.Database
       ObjectData.RowNumber = dr.NumRow
       ' CType to an enum does not check the value. An id with no named SettingEnum member still
       ' produces an enum value.
-      ObjectData.Setting = CType(dr.SettingId, Exp.SettingEnum)
+      ObjectData.Setting = CType(dr.SettingId, GartaNia.Fundamentals.Model.Setting.SettingEnum)
       ' As with Setting, an ActionId unknown to ActionType is carried through unvalidated.
-      ObjectData.ActionId = CType(dr.ActionId, Log.LogEntry.ActionType)
+      ObjectData.ActionId = CType(dr.ActionId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType)
       ObjectData.Changed = dr.Changed
       ObjectData.ChangedBy = dr.ChangedBy
       ObjectData.ChangedBy_Name = dr.ChangedBy_Name
@@ -184,7 +184,7 @@ Namespace Model.Providers.Database
       End Sub
     End Class
 
-    Private Function SettingLogLoadBySettingId_DR(ByVal settingId As Exp.SettingEnum) As Microsoft.Data.SqlClient.SqlDataReader
+    Private Function SettingLogLoadBySettingId_DR(ByVal settingId As GartaNia.Fundamentals.Model.Setting.SettingEnum) As Microsoft.Data.SqlClient.SqlDataReader
       Dim cn As New Microsoft.Data.SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
       Dim cm As New Microsoft.Data.SqlClient.SqlCommand("SettingLog_LoadBySettingId", cn)
       ' The enum is sent as its underlying integer.
@@ -224,8 +224,8 @@ Namespace Model.Providers.Database
 
     Private Sub FillProperties(ByVal ObjectData As Exp.SettingLog, ByVal dr As SettingLog_LoadListFromListIdFromBothTables)
       ObjectData.RowNumber = dr.NumRow
-      ObjectData.Setting = CType(dr.SettingId, Exp.SettingEnum)
-      ObjectData.ActionId = CType(dr.ActionId, Log.LogEntry.ActionType)
+      ObjectData.Setting = CType(dr.SettingId, GartaNia.Fundamentals.Model.Setting.SettingEnum)
+      ObjectData.ActionId = CType(dr.ActionId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType)
       ObjectData.Changed = dr.Changed
       ObjectData.ChangedBy = dr.ChangedBy
       ObjectData.ChangedBy_Name = dr.ChangedBy_Name

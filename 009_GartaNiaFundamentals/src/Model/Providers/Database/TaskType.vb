@@ -29,7 +29,7 @@ Namespace Model.Providers.Database
 		''' Returns Nothing when the procedure yields no row, and only the first row is read.
 		''' DesignName stays unset because this FillProperties overload does not fill it.
 		''' </summary>
-		Public Overrides Function LoadById(TaskTypeId As Integer) As Notification.TaskType
+		Public Overrides Function LoadById(TaskTypeId As Integer) As GartaNia.Fundamentals.Model.Notification.TaskType
 
 			Dim dr As TaskTypeLoadById
 			Dim obj As Notification.TaskType
@@ -51,13 +51,13 @@ Namespace Model.Providers.Database
 			Return obj
 		End Function
 
-		Private Sub FillProperties(objectData As Notification.TaskType, dr As TaskTypeLoadById)
+		Private Sub FillProperties(objectData As GartaNia.Fundamentals.Model.Notification.TaskType, dr As TaskTypeLoadById)
 			objectData.TaskTypeId = dr.TaskTypeId
 			objectData.Name = dr.Name
 			objectData.DesignId = dr.DesignId
 		End Sub
 
-		Private Sub FillProperties(objectData As Notification.TaskType, dr As TaskTypeLoadAll)
+		Private Sub FillProperties(objectData As GartaNia.Fundamentals.Model.Notification.TaskType, dr As TaskTypeLoadAll)
 			objectData.TaskTypeId = dr.TaskTypeId
 			objectData.DesignId = dr.DesignId
 			objectData.Name = dr.Name
@@ -68,7 +68,7 @@ Namespace Model.Providers.Database
 		''' <summary>
 		''' Returns an empty list, never Nothing, when no rows come back.
 		''' </summary>
-		Public Overrides Function LoadAll() As GartaNiaObjectList(Of Notification.TaskType)
+		Public Overrides Function LoadAll() As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Notification.TaskType)
 
 			Dim ol As New GartaNiaObjectList(Of Notification.TaskType)()
 			Dim dr As TaskTypeLoadAll
@@ -191,7 +191,7 @@ Namespace Model.Providers.Database
 		End Function
 
 
-		Public Overrides Function Save(TaskType As Notification.TaskType) As Integer
+		Public Overrides Function Save(TaskType As GartaNia.Fundamentals.Model.Notification.TaskType) As Integer
 			Dim cn As New SqlConnection(DatabaseProvider.ConnectionString)
 			Dim cm As New SqlCommand("TaskType_Save", cn)
 

@@ -23,7 +23,7 @@ Namespace Model.Providers.Database
 		''' the procedure returns no row. Only Path, Login and Password are copied, and the first
 		''' row is used if several come back.
 		''' </summary>
-		Public Overrides Function LoadByVersion(ByVal version As String, ByVal customerName As String) As LicenseManager.UpdateInfo
+		Public Overrides Function LoadByVersion(ByVal version As String, ByVal customerName As String) As GartaNia.Fundamentals.Model.LicenseManager.UpdateInfo
 			Dim res As LicenseManager.UpdateInfo = Nothing
 			Dim objdr As UpdateInfoLoadByVersion = Nothing
 

@@ -540,7 +540,7 @@ Namespace Model.Providers.Database
                 If data IsNot Nothing Then
                     'Set if user has a linked picture
                     SetUserHasLinkedPicture(data)
-                    If logAction Then GartaNia.Fundamentals.Model.Log.LogEntry.Log(DatabaseProvider, data.UserId, TableId.Users, DatabaseProvider.UserId, LogEntry.ActionType.ViewProperties, "", "", 0)
+                    If logAction Then GartaNia.Fundamentals.Model.Log.LogEntry.Log(DatabaseProvider, data.UserId, TableId.Users, DatabaseProvider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.ViewProperties, "", "", 0)
                 End If
             End Using
             Return data

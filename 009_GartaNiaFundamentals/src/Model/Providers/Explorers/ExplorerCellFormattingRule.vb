@@ -8,13 +8,13 @@ Namespace Model.Providers.Explorers
 	''' this base rebuilds records from XML.
 	''' </summary>
 	Public MustInherit Class ExplorerCellFormattingRule
-		Inherits ProviderBase(Of Explorers.ExplorerCellFormattingRule)
+		Inherits ProviderBase(Of Model.Explorers.ExplorerCellFormattingRule)
 
 #Region "Public Methods"
 
-		Public MustOverride Function Save(explorerCellFormattingRule As Explorers.ExplorerCellFormattingRule) As Integer
-		Public MustOverride Function LoadByExplorerColumnDescriptorId(explorerColumnDescriptorId As Integer) As GartaNiaObjectList(Of Explorers.ExplorerCellFormattingRule)
-		Public MustOverride Function LoadByParent(parentId As Integer, parentType As NodeType) As GartaNiaObjectList(Of Explorers.ExplorerCellFormattingRule)
+		Public MustOverride Function Save(explorerCellFormattingRule As Model.Explorers.ExplorerCellFormattingRule) As Integer
+		Public MustOverride Function LoadByExplorerColumnDescriptorId(explorerColumnDescriptorId As Integer) As GartaNiaObjectList(Of Model.Explorers.ExplorerCellFormattingRule)
+		Public MustOverride Function LoadByParent(parentId As Integer, parentType As NodeType) As GartaNiaObjectList(Of Model.Explorers.ExplorerCellFormattingRule)
 		Public MustOverride Sub Delete(explorerCellFormattingRuleId As Integer)
 
 #End Region
@@ -29,8 +29,8 @@ Namespace Model.Providers.Explorers
 		''' Rebuilding is left to the model's shared FromXml, which receives the owning Provider
 		''' along with the element.
 		''' </summary>
-		Overrides Function FromXml(currentElement As XmlElement) As Explorers.ExplorerCellFormattingRule
-			Return Explorers.ExplorerCellFormattingRule.FromXml(Me.Provider, currentElement)
+		Overrides Function FromXml(currentElement As XmlElement) As Model.Explorers.ExplorerCellFormattingRule
+			Return Model.Explorers.ExplorerCellFormattingRule.FromXml(Me.Provider, currentElement)
 		End Function
 
 #End Region

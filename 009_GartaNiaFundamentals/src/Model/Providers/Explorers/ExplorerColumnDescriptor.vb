@@ -9,12 +9,12 @@ Namespace Model.Providers.Explorers
 	''' column are loaded by its descriptor id.
 	''' </summary>
 	Public MustInherit Class ExplorerColumnDescriptor
-		Inherits ProviderBase(Of Explorers.ExplorerColumnDescriptor)
+		Inherits ProviderBase(Of Model.Explorers.ExplorerColumnDescriptor)
 
 #Region "Public methods"
 
-		Public MustOverride Function LoadByExplorerViewId(viewId As Integer) As GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor)
-		Public MustOverride Function Save(explorerColumnDescriptor As Explorers.ExplorerColumnDescriptor) As Integer
+		Public MustOverride Function LoadByExplorerViewId(viewId As Integer) As GartaNiaObjectList(Of Model.Explorers.ExplorerColumnDescriptor)
+		Public MustOverride Function Save(explorerColumnDescriptor As Model.Explorers.ExplorerColumnDescriptor) As Integer
 		Public MustOverride Sub Delete(explorerColumnDescriptorId As Integer)
 		''' <summary>
 		''' Removes every descriptor of one view in a single call, instead of calling Delete once
@@ -34,8 +34,8 @@ Namespace Model.Providers.Explorers
 		''' <summary>
 		''' Rebuilding is left to the model's shared FromXml, which receives the owning Provider.
 		''' </summary>
-		Overrides Function FromXml(currentElement As XmlElement) As Explorers.ExplorerColumnDescriptor
-			Return Explorers.ExplorerColumnDescriptor.FromXml(Me.Provider, currentElement)
+		Overrides Function FromXml(currentElement As XmlElement) As Model.Explorers.ExplorerColumnDescriptor
+			Return Model.Explorers.ExplorerColumnDescriptor.FromXml(Me.Provider, currentElement)
 		End Function
 
 #End Region

@@ -10,7 +10,7 @@ Namespace Model.Providers.Explorers
 	''' NodeType.ExplorerView.
 	''' </summary>
 	Public MustInherit Class ExplorerView
-		Inherits ProviderBase(Of Explorers.ExplorerView)
+		Inherits ProviderBase(Of Model.Explorers.ExplorerView)
 
 
 #Region "Properties"
@@ -28,26 +28,26 @@ Namespace Model.Providers.Explorers
 
 #Region "Public methods"
 
-		Public MustOverride Function LoadByType(type As Explorers.ExplorerView.ExplorerViewType,
+		Public MustOverride Function LoadByType(type As Model.Explorers.ExplorerView.ExplorerViewType,
 												checkPermissions As Boolean,
 												loadShared As Boolean,
-												loadColumnData As Boolean) As GartaNiaObjectList(Of Explorers.ExplorerView)
+												loadColumnData As Boolean) As GartaNiaObjectList(Of Model.Explorers.ExplorerView)
 
-		Public MustOverride Function LoadByNodeType(type As Explorers.ExplorerView.ExplorerViewType,
+		Public MustOverride Function LoadByNodeType(type As Model.Explorers.ExplorerView.ExplorerViewType,
 													nodeType As NodeType,
 													checkPermissions As Boolean,
-													loadColumnData As Boolean) As GartaNiaObjectList(Of Explorers.ExplorerView)
+													loadColumnData As Boolean) As GartaNiaObjectList(Of Model.Explorers.ExplorerView)
 
 		''' <summary>
 		''' This is the same lookup as LoadByNodeType, but without the loadColumnData switch.
 		''' </summary>
-		Public MustOverride Function LoadByNodeTypeWithoutColumnData(type As Explorers.ExplorerView.ExplorerViewType,
+		Public MustOverride Function LoadByNodeTypeWithoutColumnData(type As Model.Explorers.ExplorerView.ExplorerViewType,
 																	 nodeType As NodeType,
-																	 checkPermissions As Boolean) As GartaNiaObjectList(Of Explorers.ExplorerView)
+																	 checkPermissions As Boolean) As GartaNiaObjectList(Of Model.Explorers.ExplorerView)
 
-		Public MustOverride Function LoadById(explorerViewId As Integer, loadColumnData As Boolean) As Explorers.ExplorerView
+		Public MustOverride Function LoadById(explorerViewId As Integer, loadColumnData As Boolean) As Model.Explorers.ExplorerView
 
-		Public MustOverride Function Save(explorerView As Explorers.ExplorerView, logAsCopy As Boolean) As Integer
+		Public MustOverride Function Save(explorerView As Model.Explorers.ExplorerView, logAsCopy As Boolean) As Integer
 		Public MustOverride Sub Delete(explorerViewId As Integer)
 		Public MustOverride Function CheckName(explorerViewId As Integer, name As String) As Boolean
 
@@ -55,7 +55,7 @@ Namespace Model.Providers.Explorers
 		''' If the argument is omitted, column data is loaded. The default is compiled into each
 		''' caller, and overrides must declare the same True.
 		''' </summary>
-		Public MustOverride Function LoadAll(Optional loadColumnData As Boolean = True) As GartaNiaObjectList(Of Explorers.ExplorerView)
+		Public MustOverride Function LoadAll(Optional loadColumnData As Boolean = True) As GartaNiaObjectList(Of Model.Explorers.ExplorerView)
 
 		Public MustOverride Function IsInUse(explorerViewId As Integer) As Boolean
 
@@ -69,8 +69,8 @@ Namespace Model.Providers.Explorers
 			MyBase.New(provider)
 		End Sub
 
-		Overrides Function FromXml(currentElement As XmlElement) As Explorers.ExplorerView
-			Return Explorers.ExplorerView.FromXml(Me.Provider, currentElement)
+		Overrides Function FromXml(currentElement As XmlElement) As Model.Explorers.ExplorerView
+			Return Model.Explorers.ExplorerView.FromXml(Me.Provider, currentElement)
 		End Function
 
 #End Region

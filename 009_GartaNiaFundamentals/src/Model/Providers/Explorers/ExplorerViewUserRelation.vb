@@ -7,15 +7,15 @@ Namespace Model.Providers.Explorers
 	''' the node type id together.
 	''' </summary>
 	Public MustInherit Class ExplorerViewUserRelation
-		Inherits ProviderBase(Of Explorers.ExplorerViewUserRelation)
+		Inherits ProviderBase(Of Model.Explorers.ExplorerViewUserRelation)
 
 #Region "Public Methods"
 
 		''' <summary>
 		''' All three ids must be supplied; there is no lookup by user alone.
 		''' </summary>
-		Public MustOverride Function GetRelationForUserAndNode(userId As Integer, recordId As Integer, nodeTypeId As Integer) As Explorers.ExplorerViewUserRelation
-		Public MustOverride Function Save(explorerViewUserRelation As Explorers.ExplorerViewUserRelation) As Integer
+		Public MustOverride Function GetRelationForUserAndNode(userId As Integer, recordId As Integer, nodeTypeId As Integer) As Model.Explorers.ExplorerViewUserRelation
+		Public MustOverride Function Save(explorerViewUserRelation As Model.Explorers.ExplorerViewUserRelation) As Integer
 
 #End Region
 
@@ -25,8 +25,8 @@ Namespace Model.Providers.Explorers
 			MyBase.New(provider)
 		End Sub
 
-		Overrides Function FromXml(currentElement As XmlElement) As Explorers.ExplorerViewUserRelation
-			Return Explorers.ExplorerViewUserRelation.FromXml(Me.Provider, currentElement)
+		Overrides Function FromXml(currentElement As XmlElement) As Model.Explorers.ExplorerViewUserRelation
+			Return Model.Explorers.ExplorerViewUserRelation.FromXml(Me.Provider, currentElement)
 		End Function
 
 #End Region

@@ -6,11 +6,11 @@ Namespace Model.Providers.Explorers
 	''' TableId, not by recordId alone.
 	''' </summary>
 	Public MustInherit Class ObjectCustomFieldValue
-		Inherits ProviderBase(Of Explorers.ObjectCustomFieldValue)
+		Inherits ProviderBase(Of Model.Explorers.ObjectCustomFieldValue)
 
 #Region "Public Methods"
 
-		Public MustOverride Function LoadByObjectId(recordId As Integer, tableId As TableId) As GartaNiaObjectList(Of Explorers.ObjectCustomFieldValue)
+		Public MustOverride Function LoadByObjectId(recordId As Integer, tableId As TableId) As GartaNiaObjectList(Of Model.Explorers.ObjectCustomFieldValue)
 		''' <summary>
 		''' Each value is saved as a display value and as a raw value, and no model object is passed
 		''' in.
@@ -24,8 +24,8 @@ Namespace Model.Providers.Explorers
 			MyBase.New(provider)
 		End Sub
 
-		Overrides Function FromXml(currentElement As XmlElement) As Explorers.ObjectCustomFieldValue
-			Return Explorers.ObjectCustomFieldValue.FromXml(Provider, currentElement)
+		Overrides Function FromXml(currentElement As XmlElement) As Model.Explorers.ObjectCustomFieldValue
+			Return Model.Explorers.ObjectCustomFieldValue.FromXml(Provider, currentElement)
 		End Function
 
 #End Region

@@ -8,19 +8,19 @@ Namespace Model.Providers.ExternalPublish
 	''' change.
 	''' </summary>
 	Public MustInherit Class ExternalPublishSite
-		Inherits ProviderBase(Of ExternalPublish.ExternalPublishSite)
+		Inherits ProviderBase(Of Model.ExternalPublish.ExternalPublishSite)
 
 #Region "Public methods"
 
 		Public MustOverride Sub Delete(id As Integer)
 
-		Public MustOverride Function Save(externalPublishSite As ExternalPublish.ExternalPublishSite) As Integer
+		Public MustOverride Function Save(externalPublishSite As Model.ExternalPublish.ExternalPublishSite) As Integer
 
 		Public MustOverride Function CheckName(externalPublishSiteId As Integer, name As String) As Boolean
 
-		Public MustOverride Function LoadAll(loadExtendedInfo As Boolean, usePermissions As Boolean, loadFtpSites As Boolean) As GartaNiaObjectList(Of ExternalPublish.ExternalPublishSite)
-		Public MustOverride Function LoadById(id As Integer) As ExternalPublish.ExternalPublishSite
-		Public MustOverride Function LoadByElement(recordId As Integer, tableId As TableId, isPublished As Boolean) As GartaNiaObjectList(Of ExternalPublish.ExternalPublishSite)
+		Public MustOverride Function LoadAll(loadExtendedInfo As Boolean, usePermissions As Boolean, loadFtpSites As Boolean) As GartaNiaObjectList(Of Model.ExternalPublish.ExternalPublishSite)
+		Public MustOverride Function LoadById(id As Integer) As Model.ExternalPublish.ExternalPublishSite
+		Public MustOverride Function LoadByElement(recordId As Integer, tableId As TableId, isPublished As Boolean) As GartaNiaObjectList(Of Model.ExternalPublish.ExternalPublishSite)
 
 		''' <summary>
 		''' Reordering goes by site id only; there is no position argument.
@@ -41,8 +41,8 @@ Namespace Model.Providers.ExternalPublish
 			MyBase.New(provider)
 		End Sub
 
-		Overrides Function FromXml(currentElement As XmlElement) As ExternalPublish.ExternalPublishSite
-			Return ExternalPublish.ExternalPublishSite.FromXml(Me.Provider, currentElement)
+		Overrides Function FromXml(currentElement As XmlElement) As Model.ExternalPublish.ExternalPublishSite
+			Return Model.ExternalPublish.ExternalPublishSite.FromXml(Me.Provider, currentElement)
 		End Function
 
 #End Region

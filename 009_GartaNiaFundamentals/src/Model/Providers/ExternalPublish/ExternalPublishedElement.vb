@@ -8,7 +8,7 @@ Namespace Model.Providers.ExternalPublish
 	''' id or by the record id, TableId and site id together.
 	''' </summary>
 	Public MustInherit Class ExternalPublishedElement
-		Inherits ProviderBase(Of ExternalPublish.ExternalPublishedElement)
+		Inherits ProviderBase(Of Model.ExternalPublish.ExternalPublishedElement)
 
 #Region "Public methods"
 
@@ -18,17 +18,17 @@ Namespace Model.Providers.ExternalPublish
 		''' </summary>
 		Public MustOverride Sub DeleteByElement(recordId As Integer, tableId As TableId, externalPublishSiteId As Integer)
 
-		Public MustOverride Function Save(externalPublishedElement As ExternalPublish.ExternalPublishedElement) As Integer
+		Public MustOverride Function Save(externalPublishedElement As Model.ExternalPublish.ExternalPublishedElement) As Integer
 
-		Public MustOverride Function LoadAll() As GartaNiaObjectList(Of ExternalPublish.ExternalPublishedElement)
-		Public MustOverride Function LoadById(id As Integer) As ExternalPublish.ExternalPublishedElement
-		Public MustOverride Function LoadByElement(recordId As Integer, tableId As TableId, externalPublishSiteId As Integer) As ExternalPublish.ExternalPublishedElement
+		Public MustOverride Function LoadAll() As GartaNiaObjectList(Of Model.ExternalPublish.ExternalPublishedElement)
+		Public MustOverride Function LoadById(id As Integer) As Model.ExternalPublish.ExternalPublishedElement
+		Public MustOverride Function LoadByElement(recordId As Integer, tableId As TableId, externalPublishSiteId As Integer) As Model.ExternalPublish.ExternalPublishedElement
 		''' <summary>
 		''' Only this loader takes ignorePermissions. LoadByElement and LoadById have no such
 		''' switch.
 		''' </summary>
-		Public MustOverride Function LoadByRecordId(recordId As Integer, tableId As TableId, ignorePermissions As Boolean) As GartaNiaObjectList(Of ExternalPublish.ExternalPublishedElement)
-		Public MustOverride Function LoadFiltered(searchQuery As ExternalPublish.SearchQuery) As GartaNiaObjectList(Of ExternalPublish.ExternalPublishedElement)
+		Public MustOverride Function LoadByRecordId(recordId As Integer, tableId As TableId, ignorePermissions As Boolean) As GartaNiaObjectList(Of Model.ExternalPublish.ExternalPublishedElement)
+		Public MustOverride Function LoadFiltered(searchQuery As Model.ExternalPublish.SearchQuery) As GartaNiaObjectList(Of Model.ExternalPublish.ExternalPublishedElement)
 
 		''' <summary>
 		''' Resolves a name per document and site, so the same document may get a different name on
@@ -43,7 +43,7 @@ Namespace Model.Providers.ExternalPublish
 		''' <param name="itemTableId">The tableId belonging to the itemId</param>
 		''' <param name="externalPublishSiteId">The id of the xtps external publish site</param>
 		''' <param name="externalPublishNode">Contains the external path for the publish destination. If empty, the publish site path will be used.</param>
-		Public MustOverride Function Publish(itemId As Integer, itemTableId As TableId, externalPublishSiteId As Integer, externalPublishNode As ExternalPublish.ExternalPublishNode, encryptionKey As String) As ExternalPublish.ExternalPublishedElement
+		Public MustOverride Function Publish(itemId As Integer, itemTableId As TableId, externalPublishSiteId As Integer, externalPublishNode As Model.ExternalPublish.ExternalPublishNode, encryptionKey As String) As Model.ExternalPublish.ExternalPublishedElement
 		''' <summary>
 		''' The token default is compiled into each caller, and overrides must declare the same
 		''' default.
@@ -52,7 +52,7 @@ Namespace Model.Providers.ExternalPublish
 		''' <summary>
 		''' Republish, like Publish, requires the encryption key. Only the access token is optional.
 		''' </summary>
-		Public MustOverride Function Republish(id As Integer, encryptionKey As String, Optional graphAPIAccessToken As String = "") As ExternalPublish.ExternalPublishedElement
+		Public MustOverride Function Republish(id As Integer, encryptionKey As String, Optional graphAPIAccessToken As String = "") As Model.ExternalPublish.ExternalPublishedElement
 
 #End Region
 
@@ -62,8 +62,8 @@ Namespace Model.Providers.ExternalPublish
 			MyBase.New(provider)
 		End Sub
 
-		Overrides Function FromXml(currentElement As XmlElement) As ExternalPublish.ExternalPublishedElement
-			Return ExternalPublish.ExternalPublishedElement.FromXml(Me.Provider, currentElement)
+		Overrides Function FromXml(currentElement As XmlElement) As Model.ExternalPublish.ExternalPublishedElement
+			Return Model.ExternalPublish.ExternalPublishedElement.FromXml(Me.Provider, currentElement)
 		End Function
 
 #End Region

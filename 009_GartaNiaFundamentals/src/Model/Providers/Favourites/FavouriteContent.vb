@@ -7,11 +7,11 @@ Namespace Model.Providers.Favourites
 	''' Abstract store for the items inside favourite folders.
 	''' </summary>
 	Public MustInherit Class FavouriteContent
-		Inherits ProviderBase(Of Favourites.FavouriteContent)
+		Inherits ProviderBase(Of Model.Favourites.FavouriteContent)
 
 #Region "Public methods"
 
-		Public MustOverride Function LoadByFavouriteFolderId(favouriteFolderId As Integer) As GartaNiaObjectList(Of Favourites.FavouriteContent)
+		Public MustOverride Function LoadByFavouriteFolderId(favouriteFolderId As Integer) As GartaNiaObjectList(Of Model.Favourites.FavouriteContent)
 
 		Public MustOverride Sub Delete(favouriteContentId As Integer)
 		''' <summary>
@@ -19,7 +19,7 @@ Namespace Model.Providers.Favourites
 		''' </summary>
 		Public MustOverride Sub DeleteByFavouriteFolderAndUserId(favouriteFolderId As Integer, userId As Integer)
 
-		Public MustOverride Function Save(favouriteContent As Favourites.FavouriteContent) As Integer
+		Public MustOverride Function Save(favouriteContent As Model.Favourites.FavouriteContent) As Integer
 		''' <summary>
 		''' The table is given here as a NodeType. DeleteItems instead takes an Integer table id and
 		''' passes the items as one string.
@@ -35,8 +35,8 @@ Namespace Model.Providers.Favourites
 			MyBase.New(provider)
 		End Sub
 
-		Overrides Function FromXml(currentElement As XmlElement) As Favourites.FavouriteContent
-			Return Favourites.FavouriteContent.FromXml(Me.Provider, currentElement)
+		Overrides Function FromXml(currentElement As XmlElement) As Model.Favourites.FavouriteContent
+			Return Model.Favourites.FavouriteContent.FromXml(Me.Provider, currentElement)
 		End Function
 
 #End Region

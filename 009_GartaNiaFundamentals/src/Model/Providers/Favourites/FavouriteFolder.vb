@@ -8,20 +8,20 @@ Namespace Model.Providers.Favourites
 	''' id.
 	''' </summary>
 	Public MustInherit Class FavouriteFolder
-		Inherits ProviderBase(Of Favourites.FavouriteFolder)
+		Inherits ProviderBase(Of Model.Favourites.FavouriteFolder)
 
 #Region "Public methods"
 
 		Public MustOverride Function CheckName(favouriteFolderId As Integer, name As String, userId As Integer) As Boolean
-		Public MustOverride Function LoadById(favouriteFolderId As Integer) As Favourites.FavouriteFolder
+		Public MustOverride Function LoadById(favouriteFolderId As Integer) As Model.Favourites.FavouriteFolder
 		''' <summary>
 		''' loadAll defaults to False. The default is compiled into each caller, and overrides must
 		''' repeat it.
 		''' </summary>
-		Public MustOverride Function LoadByParentId(parentId As Integer, userId As Integer, Optional loadAll As Boolean = False) As GartaNiaObjectList(Of Favourites.FavouriteFolder)
-		Public MustOverride Function Save(favouriteFolder As Favourites.FavouriteFolder) As Integer
+		Public MustOverride Function LoadByParentId(parentId As Integer, userId As Integer, Optional loadAll As Boolean = False) As GartaNiaObjectList(Of Model.Favourites.FavouriteFolder)
+		Public MustOverride Function Save(favouriteFolder As Model.Favourites.FavouriteFolder) As Integer
 		Public MustOverride Sub Delete(favouriteFolderId As Integer)
-		Public MustOverride Function LoadByUserId(userId As Integer, showChildrenIndicationForContent As Boolean) As GartaNiaObjectList(Of Favourites.FavouriteFolder)
+		Public MustOverride Function LoadByUserId(userId As Integer, showChildrenIndicationForContent As Boolean) As GartaNiaObjectList(Of Model.Favourites.FavouriteFolder)
 		''' <summary>
 		''' Re-parents the folder. The new parent is given as an id, not as a folder object.
 		''' </summary>
@@ -35,8 +35,8 @@ Namespace Model.Providers.Favourites
 			MyBase.New(provider)
 		End Sub
 
-		Overrides Function FromXml(currentElement As XmlElement) As Favourites.FavouriteFolder
-			Return Favourites.FavouriteFolder.FromXml(Me.Provider, currentElement)
+		Overrides Function FromXml(currentElement As XmlElement) As Model.Favourites.FavouriteFolder
+			Return Model.Favourites.FavouriteFolder.FromXml(Me.Provider, currentElement)
 		End Function
 
 #End Region

@@ -1072,7 +1072,7 @@ Namespace Model.Providers.Offline
             End If
         End Function
 
-        Public Overrides Function VerifyPhraseMergeOptions(ByVal documentId As Integer, ByVal phraseMergeOptions As Model.Document.PhraseMergeOptions) As Fundamentals.Model.Document
+        Public Overrides Function VerifyPhraseMergeOptions(ByVal documentId As Integer, ByVal phraseMergeOptions As Model.PhraseMergeOptions) As Fundamentals.Model.Document
             If SharedOnlineProvider IsNot Nothing Then
                 Return SharedOnlineProvider.Document.VerifyPhraseMergeOptions(documentId, phraseMergeOptions)
             Else

@@ -259,7 +259,7 @@ Public Class UserPreferences : Inherits GartaNia.Fundamentals.Model.Providers.Pr
             If Not offlineApplicationPreferences Is Nothing Then
                 ' The dictionary is created when missing so the merge below can add to it.
                 If applicationPreferences.UserSettings Is Nothing Then
-                    applicationPreferences.UserSettings = New Fundamentals.GartaNiaDictionary(Of Fundamentals.Model.Setting.SettingEnum, Fundamentals.Model.Setting.Value)
+                    applicationPreferences.UserSettings = New GartaNia.Fundamentals.Model.GartaNiaDictionary(Of Fundamentals.Model.Setting.SettingEnum, Fundamentals.Model.Setting.Value)
                 End If
                 ' offlineApplicationPreferences.UserSettings must not be Nothing here; it is
                 ' iterated without a check.

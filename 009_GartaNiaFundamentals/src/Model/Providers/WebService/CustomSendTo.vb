@@ -85,7 +85,7 @@ Namespace Model.Providers.WebService
         ''' No parameters are sent, including no user id. The reply holds lists grouped by ItemType
         ''' and is parsed by FromXmlStringNew, which takes the provider as its second argument.
         ''' </summary>
-        Public Overrides Function LoadAllByCurrentUserId() As DataTypes.GartaNiaDictionary(Of Model.CustomSendTo.ItemType, GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.CustomSendTo))
+        Public Overrides Function LoadAllByCurrentUserId() As GartaNia.Fundamentals.Model.GartaNiaDictionary(Of Model.CustomSendTo.ItemType, GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.CustomSendTo))
             Dim request As New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request
 
             Dim response = WebServiceProvider.Execute(Job.CustomSendTo_Command_LoadAllByCurrentUserId, request)
@@ -94,7 +94,7 @@ Namespace Model.Providers.WebService
                 Return Nothing
             End If
 
-            Return DataTypes.GartaNiaDictionary(Of Model.CustomSendTo.ItemType, GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.CustomSendTo)).FromXmlStringNew(response.ToString, Provider)
+            Return GartaNia.Fundamentals.Model.GartaNiaDictionary(Of Model.CustomSendTo.ItemType, GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.CustomSendTo)).FromXmlStringNew(response.ToString, Provider)
 
         End Function
     End Class

@@ -57,7 +57,7 @@ Namespace Model.Providers.WebService
             Return response.ToString()
         End Function
 
-        Public Overrides Function LoadBySearchQuery(searchQuery As SearchQuery) As GartaNiaObjectList(Of Shipment)
+        Public Overrides Function LoadBySearchQuery(searchQuery As GartaNia.Fundamentals.Model.DigitalPost.SearchQuery) As GartaNiaObjectList(Of Shipment)
             Dim request As New Provider.Request
             request.Parameters.Add("searchQuery", searchQuery.ToXmlString())
             Dim response As Provider.Response = Me.WebServiceProvider.Execute(Enums.Job.LoadSearchQuery, request)

@@ -599,7 +599,7 @@ Namespace Model.Providers.WebService
         ''' </summary>
         Public Overloads Overrides Function CheckIn(documentVersion As Model.DocumentVersion, documentId As Integer, comment As String, actionType As ActionType,
                                            keepDocumentCheckedOut As Boolean, cultureName As String, logActionId As Enums.DocumentVersionLogAction,
-                                           docsOpen As Boolean, userId As Integer, logActionType As Log.LogEntry.ActionType, setlastEditedDate As Boolean,
+                                           docsOpen As Boolean, userId As Integer, logActionType As GartaNia.Fundamentals.Model.Log.LogEntry.ActionType, setlastEditedDate As Boolean,
                                            pathToThumbnail As String, setCurrentPublished As Boolean, lastEditedDate As Date, publishedDate As Date,
                                            skipChangingLastEditedPublished As Boolean, newStatusId As Integer, homeDirectoryPath As String,
                                            ByRef feedBackMessages As String, Optional contentPath As String = "", Optional isSilentCheckin As Boolean = False,

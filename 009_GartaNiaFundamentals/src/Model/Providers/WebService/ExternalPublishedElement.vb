@@ -99,7 +99,7 @@ Namespace Model.Providers.Webservice
         ''' <summary>
         ''' searchQuery must not be Nothing. The whole query is sent as XML text.
         ''' </summary>
-        Public Overrides Function LoadFiltered(searchQuery As SearchQuery) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.ExternalPublish.ExternalPublishedElement)
+        Public Overrides Function LoadFiltered(searchQuery As GartaNia.Fundamentals.Model.ExternalPublish.SearchQuery) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.ExternalPublish.ExternalPublishedElement)
             Dim request As New Provider.Request
             request.Parameters.Add("searchQuery", searchQuery.ToXmlString)
             Dim response As Provider.Response = WebServiceProvider.Execute(Job.ExternalPublishedElement_LoadFiltered, request)

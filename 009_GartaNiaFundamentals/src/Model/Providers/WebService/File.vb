@@ -271,7 +271,7 @@ Public Class File
     ''' <param name="fileId"></param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Overrides Function Delete(ByVal fileId As Integer, ByVal logActionType As Log.LogEntry.ActionType) As Boolean
+    Public Overrides Function Delete(ByVal fileId As Integer, ByVal logActionType As GartaNia.Fundamentals.Model.Log.LogEntry.ActionType) As Boolean
         Dim request As New Providers.WebService.Provider.Request()
         request.Parameters.Add("fileId", fileId)
         request.Parameters.Add("logActionType", CInt(logActionType))

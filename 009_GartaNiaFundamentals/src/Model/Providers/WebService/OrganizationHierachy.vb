@@ -273,23 +273,23 @@ Namespace Model.Providers.WebService
         End Function
         Public Overrides Function LoadDocumentsByMailListTypeId(mailListTypeId As Integer, dateFrom As DateTime, dateTo As DateTime) As GartaNiaObjectList(Of HierachyItems.HierarchyItem)
         End Function
-        Public Overrides Sub Move(item As Document, destination As Document)
+        Public Overrides Sub Move(item As GartaNia.Fundamentals.Model.HierachyItems.Organization.Document, destination As GartaNia.Fundamentals.Model.HierachyItems.Organization.Document)
         End Sub
-        Public Overrides Sub Move(item As Document, destination As File)
+        Public Overrides Sub Move(item As GartaNia.Fundamentals.Model.HierachyItems.Organization.Document, destination As GartaNia.Fundamentals.Model.HierachyItems.Organization.File)
         End Sub
-        Public Overrides Sub Move(item As Document, destination As HierachyItems.Organization.FileFolder)
+        Public Overrides Sub Move(item As GartaNia.Fundamentals.Model.HierachyItems.Organization.Document, destination As HierachyItems.Organization.FileFolder)
         End Sub
-        Public Overrides Sub Move(item As File, destination As File)
+        Public Overrides Sub Move(item As GartaNia.Fundamentals.Model.HierachyItems.Organization.File, destination As GartaNia.Fundamentals.Model.HierachyItems.Organization.File)
         End Sub
-        Public Overrides Sub Move(item As HierachyItems.Organization.FileFolder, destination As File)
+        Public Overrides Sub Move(item As HierachyItems.Organization.FileFolder, destination As GartaNia.Fundamentals.Model.HierachyItems.Organization.File)
         End Sub
         Public Overrides Sub Move(item As HierachyItems.Organization.FileFolder, destination As HierachyItems.Organization.FileFolder)
         End Sub
-        Public Overrides Sub Move(item As OrganizationalUnit, destination As OrganizationalUnit)
+        Public Overrides Sub Move(item As GartaNia.Fundamentals.Model.HierachyItems.Organization.OrganizationalUnit, destination As GartaNia.Fundamentals.Model.HierachyItems.Organization.OrganizationalUnit)
         End Sub
-        Public Overrides Sub Move(item As OrganizationalUnitFolder, destination As OrganizationalUnit)
+        Public Overrides Sub Move(item As GartaNia.Fundamentals.Model.HierachyItems.Organization.OrganizationalUnitFolder, destination As GartaNia.Fundamentals.Model.HierachyItems.Organization.OrganizationalUnit)
         End Sub
-        Public Overrides Sub Move(item As OrganizationalUnitFolder, destination As OrganizationalUnitFolder)
+        Public Overrides Sub Move(item As GartaNia.Fundamentals.Model.HierachyItems.Organization.OrganizationalUnitFolder, destination As GartaNia.Fundamentals.Model.HierachyItems.Organization.OrganizationalUnitFolder)
         End Sub
         Public Overrides Sub Reload(hierachyItem As OrganizationItem)
         End Sub

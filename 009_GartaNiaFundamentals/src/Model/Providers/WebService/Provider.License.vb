@@ -44,7 +44,7 @@ Namespace Model.Providers.Webservice
 #End Region
 
 #Region " LoadById "
-		Public Overrides Function LoadById(licenseId As Integer) As LicenseManager.License
+		Public Overrides Function LoadById(licenseId As Integer) As GartaNia.Fundamentals.Model.LicenseManager.License
 		End Function
 #End Region
 
@@ -54,12 +54,12 @@ Namespace Model.Providers.Webservice
 #End Region
 
 #Region " LoadByInstallationId "
-		Public Overrides Function LoadByInstallationId(installationId As Integer) As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of LicenseManager.License)
+		Public Overrides Function LoadByInstallationId(installationId As Integer) As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.License)
 		End Function
 #End Region
 
 #Region " Save "
-		Public Overrides Function Save(license As LicenseManager.License) As Integer
+		Public Overrides Function Save(license As GartaNia.Fundamentals.Model.LicenseManager.License) As Integer
 		End Function
 #End Region
 

@@ -53,8 +53,8 @@ Namespace Model.Providers.Database.MetaForms
     ''' Returns a dictionary from field name to count for the names passed in. Names the procedure
     ''' returns no row for get no entry.
     ''' </summary>
-    Public Overrides Function LoadItemsCountByFieldNameList(nameList As String) As GartaNia.Fundamentals.GartaNiaDictionary(Of String, Integer)
-      Dim dic As New GartaNia.Fundamentals.GartaNiaDictionary(Of String, Integer)
+    Public Overrides Function LoadItemsCountByFieldNameList(nameList As String) As GartaNia.Fundamentals.Model.GartaNiaDictionary(Of String, Integer)
+      Dim dic As New GartaNia.Fundamentals.Model.GartaNiaDictionary(Of String, Integer)
       Dim dr As GetItemsCountByFieldNameList = Nothing
       Try
         ' The name list goes to the procedure as one string, unchanged. How it is split is up to

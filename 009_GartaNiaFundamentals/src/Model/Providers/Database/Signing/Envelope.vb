@@ -630,7 +630,7 @@ Namespace Model.Providers.Database.Signing
     ''' Returns Nothing, not an empty list, when searchQuery is Nothing. Exceptions are not caught
     ''' here and propagate to the caller after the reader is closed.
     ''' </summary>
-    Public Overrides Function LoadBySearchQuery(ByVal searchQuery As SearchQuery) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Signing.Envelope)
+    Public Overrides Function LoadBySearchQuery(ByVal searchQuery As GartaNia.Fundamentals.Model.Signing.SearchQuery) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Signing.Envelope)
       If searchQuery Is Nothing Then Return Nothing
 
       Dim objectList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Signing.Envelope)

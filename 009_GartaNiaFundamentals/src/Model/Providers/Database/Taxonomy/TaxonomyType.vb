@@ -216,7 +216,7 @@ Namespace Model.Providers.Database.Taxonomy
         ''' Matching links are skipped, not updated. A Nothing or empty list deletes every stored
         ''' link.
         ''' </summary>
-        Public Overrides Sub SaveList(ByVal taxonomyTypeList As GartaNiaObjectList(Of HierachyItems.Taxonomy.TaxonomyType), tableId As TableId, recordId As Integer, logEntryId As Integer, logEntryDataId As Integer, logActionType As LogEntry.ActionType)
+        Public Overrides Sub SaveList(ByVal taxonomyTypeList As GartaNiaObjectList(Of HierachyItems.Taxonomy.TaxonomyType), tableId As TableId, recordId As Integer, logEntryId As Integer, logEntryDataId As Integer, logActionType As GartaNia.Fundamentals.Model.Log.LogEntry.ActionType)
             Dim taxonomyTypes As GartaNiaObjectList(Of HierachyItems.Taxonomy.TaxonomyType)
 
             ' load all with table type and record id

@@ -87,7 +87,7 @@ Namespace Model.Providers.Webservice.LetterMailing
         ''' The flags and sender are forwarded unchanged. Any checking of how they combine, such as
         ''' addPrimaryPersonOnly together with addAllPersons, is left to the server.
         ''' </summary>
-        Public Overrides Function CreateEntriesForContactList(letterMailingListId As Integer, contactListId As Integer, addPrimaryPersonOnly As Boolean, addAllPersons As Boolean, includeCompaniesWithoutPersons As Boolean, addressPriority As AddressPriority, contactReplacement As String, sender As Integer) As Fundamentals.GartaNiaDictionary(Of Integer, String)
+        Public Overrides Function CreateEntriesForContactList(letterMailingListId As Integer, contactListId As Integer, addPrimaryPersonOnly As Boolean, addAllPersons As Boolean, includeCompaniesWithoutPersons As Boolean, addressPriority As AddressPriority, contactReplacement As String, sender As Integer) As GartaNia.Fundamentals.Model.GartaNiaDictionary(Of Integer, String)
             Dim request As New Model.Providers.WebService.Provider.Request
 
             request.Parameters.Add("letterMailingListId", letterMailingListId)
@@ -108,7 +108,7 @@ Namespace Model.Providers.Webservice.LetterMailing
             Else
                 ' The reply is an XML dictionary keyed by integer with string values. A null reply
                 ' gives Nothing rather than an empty dictionary.
-                Return Fundamentals.GartaNiaDictionary(Of Integer, String).FromXmlStringNew(response.ToString)
+                Return GartaNia.Fundamentals.Model.GartaNiaDictionary(Of Integer, String).FromXmlStringNew(response.ToString)
             End If
         End Function
 
