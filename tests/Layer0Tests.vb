@@ -1,8 +1,5 @@
 Imports System.ComponentModel
-Imports System.IO
-Imports System.Net
 Imports System.Text
-Imports System.Threading
 Imports System.Windows.Forms
 Imports CPRIntegration
 
@@ -26,43 +23,21 @@ Public Class Layer0Tests
 
     ''' <summary>A register on 127.0.0.1: the sign-on answers with a cookie, the query with the person's data.</summary>
     Private Shared Function ServeRegister(reply As String) As String
-        Dim listener As New Sockets.TcpListener(IPAddress.Loopback, 0)
-        listener.Start()
-        Dim worker As New Thread(Sub()
-                                     For i = 1 To 2
-                                         Using client = listener.AcceptTcpClient(), stream = client.GetStream()
-                                             Dim reader As New StreamReader(stream, Encoding.GetEncoding("iso-8859-1"))
-                                             Dim length = 0, cookie = ""
-                                             Dim line = reader.ReadLine()
-                                             Do While line <> ""
-                                                 If line.StartsWith("Content-Length:") Then length = CInt(line.Substring(15).Trim())
-                                                 If line.StartsWith("Cookie:") Then cookie = line.Substring(7).Trim()
-                                                 line = reader.ReadLine()
-                                             Loop
-                                             Dim chars(length - 1) As Char
-                                             reader.ReadBlock(chars, 0, length)
-                                             Dim body = New String(chars)
-                                             Dim head = "HTTP/1.1 200 OK" & vbCrLf
-                                             ' The query must carry the sign-on's cookie, else the register refuses it.
-                                             If i = 1 Then
-                                                 head &= "Set-Cookie: session=42" & vbCrLf
-                                                 body = "<ok/>"
-                                             ElseIf cookie = "session=42" AndAlso body.Contains("0101011234") Then
-                                                 body = reply
-                                             Else
-                                                 body = "<root><Gctp><Kvit r=""Fejl"" t=""no session""/></Gctp></root>"
-                                             End If
-                                             Dim bytes = Encoding.GetEncoding(1252).GetBytes(body)
-                                             Dim headBytes = Encoding.ASCII.GetBytes(head & "Content-Length: " & bytes.Length & vbCrLf & "Connection: close" & vbCrLf & vbCrLf)
-                                             stream.Write(headBytes, 0, headBytes.Length)
-                                             stream.Write(bytes, 0, bytes.Length)
-                                         End Using
-                                     Next
-                                     listener.Stop()
-                                 End Sub)
-        worker.IsBackground = True
-        worker.Start()
-        Return "http://127.0.0.1:" & CType(listener.LocalEndpoint, IPEndPoint).Port & "/cpr"
+        Dim signedOn = False
+        Return Loopback.Serve(2, Function(request)
+                                     Dim answer As New Loopback.Reply()
+                                     ' The query must carry the sign-on's cookie, else the register refuses it.
+                                     Dim body = "<root><Gctp><Kvit r=""Fejl"" t=""no session""/></Gctp></root>"
+                                     If Not signedOn Then
+                                         signedOn = True
+                                         answer.Headers("Set-Cookie") = "session=42"
+                                         body = "<ok/>"
+                                     ElseIf request.Headers("Cookie") = "session=42" AndAlso request.Body.Contains("0101011234") Then
+                                         body = reply
+                                     End If
+                                     answer.Body = Encoding.GetEncoding(1252).GetBytes(body)
+                                     Return answer
+                                 End Function) & "/cpr"
     End Function
 
     <Fact>

@@ -7,10 +7,10 @@ Public Class SigningTests
 
     <Fact>
     Public Sub ErrorCodesCarryTheirLabel()
-        Dim label = CType(Attribute.GetCustomAttribute(GetType(ErrorCodeType).GetField("AccountGetByIdBadRequest"), GetType(LabelAttribute)), LabelAttribute)
+        Dim label = CType(Attribute.GetCustomAttribute(GetType(Global.SigningEnums.ErrorCodeType).GetField("AccountGetByIdBadRequest"), GetType(Global.SigningEnums.LabelAttribute)), Global.SigningEnums.LabelAttribute)
         Assert.Equal("@ErrorCodeType_BadRequest", label.LabelAlias)
         Assert.False(label.HasAttributes)
-        Assert.True(New LabelAttribute("x {0}").HasAttributes)
+        Assert.True(New Global.SigningEnums.LabelAttribute("x {0}").HasAttributes)
     End Sub
 
     <Fact>

@@ -91,8 +91,8 @@ Public Class MetaFormConverter
                 hasDocumentsTab = True
             End If
         Next
-        WriteXMLAttribute("hasNotes", Convert.ToString(If(hasUtilityTab = True, "1", "0")))
-        WriteXMLAttribute("showDocumentsTab", Convert.ToString(If(hasDocumentsTab = True, "1", "0")))
+        WriteXMLAttribute("hasNotes", System.Convert.ToString(If(hasUtilityTab = True, "1", "0")))
+        WriteXMLAttribute("showDocumentsTab", System.Convert.ToString(If(hasDocumentsTab = True, "1", "0")))
         WriteXMLAttribute("displayRowCount", "1")
         WriteXMLAttribute("visibleRowCount", "3")
 

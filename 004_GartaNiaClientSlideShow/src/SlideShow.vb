@@ -218,7 +218,17 @@ Public Class SlideShow
         Me.BackColor = System.Drawing.Color.Gainsboro
     End Sub
 
+    ''' <summary>
+    ''' The seconds each image is shown while playing; it is the TimeInterval that Play reads.
+    ''' </summary>
     Public Property TimerInterval As Integer
+        Get
+            Return TimeInterval
+        End Get
+        Set(value As Integer)
+            TimeInterval = value
+        End Set
+    End Property
 
 End Class
 

@@ -33,7 +33,7 @@ Public Class CVRApiFunctions
 					If setting IsNot Nothing Then
 						Dim settingObject As StringValue = DirectCast(setting.Value, StringValue)
 						If settingObject IsNot Nothing Then
-							_CVRApiUrl = settingObject.Value
+							_CVRApiUrl = settingObject.Value(TypeSetting.AdminSetting)
 						End If
 					End If
 				Catch
@@ -57,7 +57,7 @@ Public Class CVRApiFunctions
 					If setting IsNot Nothing Then
 						Dim settingObject As StringValue = DirectCast(setting.Value, StringValue)
 						If settingObject IsNot Nothing Then
-							_CVRApiUserName = settingObject.Value
+							_CVRApiUserName = settingObject.Value(TypeSetting.AdminSetting)
 						End If
 					End If
 				Catch
@@ -79,7 +79,7 @@ Public Class CVRApiFunctions
 						' the cast must match that type.
 						Dim settingObject As PasswordValue = DirectCast(setting.Value, PasswordValue)
 						If settingObject IsNot Nothing Then
-							_CVRApiPassword = settingObject.Value
+							_CVRApiPassword = settingObject.Value(TypeSetting.AdminSetting)
 						End If
 					End If
 				Catch
@@ -95,12 +95,12 @@ Public Class CVRApiFunctions
 #Region "[Get CVR]"
 
 	Public Shared Function GetCVRInfo(ByVal provider As Provider, ByVal cvrNumber As String) As JSON_functions.JsonModel.CVR.CVRResponseBase
-		Dim requestModel As New JSON_functions.JsonModel.CVR.CVRAPiRequestModel(JSON_functions.JsonModel.CVR.RequestType.GetCvr, cvrNumber)
+		Dim requestModel As New JSON_functions.JsonModel.CVR.CVRAPiRequestModel(JSON_functions.JsonModel.CVR.RequestType.CVR, cvrNumber)
 		Return JSON_functions.JsonModel.CVR.CVRModel.Deserialize(CallCVRApi(provider, requestModel, CVR_LINK_PART))
 	End Function
 
 	Public Shared Function GetCVRInfoByName(ByVal provider As Provider, ByVal name As String) As JSON_functions.JsonModel.CVR.CVRResponseBase
-		Dim requestModel As New JSON_functions.JsonModel.CVR.CVRAPiRequestModel(JSON_functions.JsonModel.CVR.RequestType.GetCvrByName, name)
+		Dim requestModel As New JSON_functions.JsonModel.CVR.CVRAPiRequestModel(JSON_functions.JsonModel.CVR.RequestType.CVRName, name)
 		Return JSON_functions.JsonModel.CVR.CVRModel.Deserialize(CallCVRApi(provider, requestModel, CVR_LINK_PART))
 	End Function
 
@@ -109,19 +109,19 @@ Public Class CVRApiFunctions
 #Region "[Get Punit]"
 
 	Public Shared Function GetPUnitInfo(ByVal provider As Provider, ByVal pNumbers() As String) As JSON_functions.JsonModel.CVR.CVRResponseBase
-		Dim requestModel As New JSON_functions.JsonModel.CVR.CVRAPiRequestModel(JSON_functions.JsonModel.CVR.RequestType.GetPunit, pNumbers)
+		Dim requestModel As New JSON_functions.JsonModel.CVR.CVRAPiRequestModel(JSON_functions.JsonModel.CVR.RequestType.PUnit, pNumbers)
 		Return JSON_functions.JsonModel.CVR.PUnitModel.Deserialize(CallCVRApi(provider, requestModel, PUNIT_LINK_PART))
 	End Function
 
 	Public Shared Function GetPUnitInfoByCVR(ByVal provider As Provider, ByVal pNumber As String) As JSON_functions.JsonModel.CVR.CVRResponseBase
-		' This sends a GetCvr-type request to the production-unit path, so units are matched
+		' This sends a CVR-type request to the production-unit path, so units are matched
 		' by company number rather than unit number.
-		Dim requestModel As New JSON_functions.JsonModel.CVR.CVRAPiRequestModel(JSON_functions.JsonModel.CVR.RequestType.GetCvr, pNumber)
+		Dim requestModel As New JSON_functions.JsonModel.CVR.CVRAPiRequestModel(JSON_functions.JsonModel.CVR.RequestType.CVR, pNumber)
 		Return JSON_functions.JsonModel.CVR.PUnitModel.Deserialize(CallCVRApi(provider, requestModel, PUNIT_LINK_PART))
 	End Function
 
 	Public Shared Function GetPUnitInfoByName(ByVal provider As Provider, ByVal name As String) As JSON_functions.JsonModel.CVR.CVRResponseBase
-		Dim requestModel As New JSON_functions.JsonModel.CVR.CVRAPiRequestModel(JSON_functions.JsonModel.CVR.RequestType.GetPunitByName, name)
+		Dim requestModel As New JSON_functions.JsonModel.CVR.CVRAPiRequestModel(JSON_functions.JsonModel.CVR.RequestType.PUnitName, name)
 		Return JSON_functions.JsonModel.CVR.PUnitModel.Deserialize(CallCVRApi(provider, requestModel, PUNIT_LINK_PART))
 	End Function
 
@@ -423,7 +423,7 @@ Public Class CVRApiFunctions
 		' given credentials. Any failure other than a WebException yields False, because
 		' CallCVRApi returns an empty string.
 		Dim testCVR As String = "25797620"
-		Dim requestModel As New JSON_functions.JsonModel.CVR.CVRAPiRequestModel(JSON_functions.JsonModel.CVR.RequestType.GetCvr, testCVR)
+		Dim requestModel As New JSON_functions.JsonModel.CVR.CVRAPiRequestModel(JSON_functions.JsonModel.CVR.RequestType.CVR, testCVR)
 		Dim jsonData As String = CallCVRApi(provider, requestModel, CVR_LINK_PART, userName, password)
 		Dim cvrModel As JSON_functions.JsonModel.CVR.CVRModel = JSON_functions.JsonModel.CVR.CVRModel.Deserialize(jsonData)
 
@@ -490,7 +490,7 @@ Public Class CVRApiFunctions
 			Dim isLogged As Boolean = False
 
 			If provider IsNot Nothing Then
-				LogException.Log(provider, ex.ToString(), ExceptionType.VirkOnline, True)
+				LogException.Log(provider, ex.ToString(), ExceptionType.CVRAPI, True)
 				isLogged = True
 			End If
 			Dim status As Int32? = ex.Status
@@ -498,7 +498,7 @@ Public Class CVRApiFunctions
 			Throw New VirkServiceException(ex.Message, ex, isLogged)
 		Catch ex As Exception
 			If provider IsNot Nothing Then
-				LogException.Log(provider, ex.ToString(), ExceptionType.VirkOnline, True)
+				LogException.Log(provider, ex.ToString(), ExceptionType.CVRAPI, True)
 			End If
 			Return String.Empty
 		End Try

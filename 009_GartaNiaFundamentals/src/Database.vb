@@ -272,7 +272,7 @@ Public Class Database
         ''' <remarks></remarks>
         Public Shared Function Null2Bool(ByVal value As Object, Optional nullDefault As Boolean = False) As Boolean
             ' Nothing, DBNull and whitespace-only text all give nullDefault.
-            If value Is Nothing OrElse Convert.IsDBNull(value) Then
+            If value Is Nothing OrElse System.Convert.IsDBNull(value) Then
                 Null2Bool = nullDefault
                 Exit Function
             End If
@@ -293,7 +293,7 @@ Public Class Database
             End If
 
             Try
-                Null2Bool = Convert.ToBoolean(value)
+                Null2Bool = System.Convert.ToBoolean(value)
             Catch
                 Null2Bool = nullDefault
             End Try
@@ -306,7 +306,7 @@ Public Class Database
         ''' <param name="nullDefault">Default value to return if returned value is null </param>
         ''' <remarks></remarks>
         Public Shared Function Null2Dbl(ByVal value As Object, Optional nullDefault As Double = 0) As Double
-            If value Is Nothing OrElse Convert.IsDBNull(value) Then
+            If value Is Nothing OrElse System.Convert.IsDBNull(value) Then
                 Null2Dbl = nullDefault
                 Exit Function
             End If
@@ -336,7 +336,7 @@ Public Class Database
             ' so a Boolean False gives 0, not nullDefault. Failures return nullDefault instead of
             ' throwing.
             Try
-                Null2Dbl = Convert.ToDouble(value)
+                Null2Dbl = System.Convert.ToDouble(value)
             Catch
                 Null2Dbl = nullDefault
             End Try
@@ -351,7 +351,7 @@ Public Class Database
         Public Shared Function Null2Date(ByVal value As Object, Optional nullDefault As Date = #12:00:00 AM#) As Date
             ' The default literal #12:00:00 AM# has no date part, so it equals Date.MinValue, the
             ' same value GetDate passes.
-            If value Is Nothing OrElse Convert.IsDBNull(value) Then
+            If value Is Nothing OrElse System.Convert.IsDBNull(value) Then
                 Null2Date = nullDefault
                 Exit Function
             End If
@@ -371,7 +371,7 @@ Public Class Database
             End If
 
             Try
-                Null2Date = Convert.ToDateTime(value)
+                Null2Date = System.Convert.ToDateTime(value)
             Catch
                 Null2Date = nullDefault
             End Try
@@ -384,7 +384,7 @@ Public Class Database
         ''' <param name="nullDefault">Default value to return if returned value is null </param>
         ''' <remarks></remarks>
         Public Shared Function Null2Lng(ByVal value As Object, Optional nullDefault As Long = 0) As Long
-            If value Is Nothing OrElse Convert.IsDBNull(value) Then
+            If value Is Nothing OrElse System.Convert.IsDBNull(value) Then
                 Null2Lng = nullDefault
                 Exit Function
             End If
@@ -410,7 +410,7 @@ Public Class Database
             ' Reached for text such as "2.6", which makes Convert.ToInt64 throw, or for non-string
             ' values such as a Double 2.6, which rounds to 3. Failures return nullDefault.
             Try
-                Null2Lng = Convert.ToInt64(value)
+                Null2Lng = System.Convert.ToInt64(value)
             Catch
                 Null2Lng = nullDefault
             End Try
@@ -423,7 +423,7 @@ Public Class Database
         ''' <param name="nullDefault">Default value to return if returned value is null </param>
         ''' <remarks></remarks>
         Public Shared Function Null2Int(ByVal value As Object, Optional nullDefault As Integer = 0) As Integer
-            If value Is Nothing OrElse Convert.IsDBNull(value) Then
+            If value Is Nothing OrElse System.Convert.IsDBNull(value) Then
                 Null2Int = nullDefault
                 Exit Function
             End If
@@ -452,7 +452,7 @@ Public Class Database
                 ' A Double 3.7 rounds to 4 and 2.5 rounds to 2, because halves go to the even
                 ' number. An Int64 of 3000000000 overflows, and the catch returns nullDefault. The
                 ' text "3.7" throws a FormatException and also returns nullDefault.
-                Null2Int = Convert.ToInt32(value)
+                Null2Int = System.Convert.ToInt32(value)
             Catch
                 Null2Int = nullDefault
             End Try
@@ -465,7 +465,7 @@ Public Class Database
         ''' <param name="nullDefault">Default value to return if returned value is null </param>
         ''' <remarks></remarks>
         Public Shared Function Null2Str(ByVal value As Object, Optional nullDefault As String = "") As String
-            If value Is Nothing OrElse Convert.IsDBNull(value) Then
+            If value Is Nothing OrElse System.Convert.IsDBNull(value) Then
                 Null2Str = nullDefault
                 Exit Function
             End If
@@ -526,7 +526,7 @@ Public Class Database
             If Value = "" Then
                 Empty2Long = NullDefault
             Else
-                Empty2Long = Convert.ToInt64(Value)
+                Empty2Long = System.Convert.ToInt64(Value)
             End If
 
         End Function

@@ -1911,7 +1911,7 @@ Public Class EnumValueToLabel
     ''' <summary>
     ''' Get label from Label.LabelAlias of MemberInfo (enumValue).ToString
     ''' </summary>
-    Public Shared Function EnumValueToString(ByVal provider As Model.Provider, ByVal enumValue) As String
+    Public Shared Function EnumValueToString(ByVal provider As Model.Provider, ByVal enumValue As Object) As String
         ' Follows the same rules as the overload above. A value with no named member makes GetName
         ' return Nothing, and GetField then throws. A member with no LabelAttribute gives its
         ' name, except NodeType.Abstract, which gives an empty text.

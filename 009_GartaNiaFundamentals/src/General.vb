@@ -71,7 +71,7 @@ Public Class General
             If d = 0 Then
                 Return NullDefault
             Else
-                Return Convert.ToDecimal(d, Globalization.CultureInfo.InvariantCulture)
+                Return System.Convert.ToDecimal(d, Globalization.CultureInfo.InvariantCulture)
             End If
         Else
             Return NullDefault
@@ -390,7 +390,7 @@ Public Class General
         Try
             ' Base64 is tried first, so text valid in both forms is read as Base64: "ABCD" yields
             ' three bytes, not two.
-            Return Convert.FromBase64String(s)
+            Return System.Convert.FromBase64String(s)
         Catch
         End Try
 
@@ -403,7 +403,7 @@ Public Class General
                 Dim result(hex.Length \ 2 - 1) As Byte
                 For i As Integer = 0 To result.Length - 1
                     ' Each two characters become one byte: "1A-2B" gives 0x1A, 0x2B.
-                    result(i) = Convert.ToByte(hex.Substring(i * 2, 2), 16)
+                    result(i) = System.Convert.ToByte(hex.Substring(i * 2, 2), 16)
                 Next
                 Return result
             Catch

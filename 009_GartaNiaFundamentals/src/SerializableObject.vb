@@ -321,7 +321,7 @@ Public Class SerializableObject
         ' GetString returns "" for a missing attribute, and that decodes to an empty array
         ' rather than Nothing.
         If GetString(currentElement, attributeName) IsNot Nothing Then
-            Return Convert.FromBase64String(GetString(currentElement, attributeName))
+            Return System.Convert.FromBase64String(GetString(currentElement, attributeName))
         Else
             Return Nothing
         End If
@@ -352,7 +352,7 @@ Public Class SerializableObject
             Return Nothing
         End If
 
-        Dim bytes = Convert.FromBase64String(s)
+        Dim bytes = System.Convert.FromBase64String(s)
         s = String.Empty
         GC.Collect()
 
@@ -424,7 +424,7 @@ Public Class SerializableObject
 
         ' InnerText is never Nothing, so an empty element yields an empty array.
         If GetString(currentElement) IsNot Nothing Then
-            Return Convert.FromBase64String(GetString(currentElement))
+            Return System.Convert.FromBase64String(GetString(currentElement))
         Else
             Return Nothing
         End If
@@ -500,7 +500,7 @@ Public Class SerializableObject
     End Sub
 
     Protected Sub SetAttribute(ByVal currentElement As XmlElement, ByVal attributeName As String, ByVal attributeValue() As Byte)
-        SetAttribute(currentElement, attributeName, If(attributeValue Is Nothing, Nothing, Convert.ToBase64String(attributeValue)))
+        SetAttribute(currentElement, attributeName, If(attributeValue Is Nothing, Nothing, System.Convert.ToBase64String(attributeValue)))
     End Sub
 
     Protected Sub SetAttribute(ByVal currentElement As XmlElement, ByVal attributeName As String, ByVal attributeValue As Guid)
@@ -530,7 +530,7 @@ Public Class SerializableObject
     End Sub
 
     Protected Sub AddSimpleElement(ByVal currentElement As XmlElement, ByVal elementName As String, ByVal elementValue() As Byte)
-        AddSimpleElement(currentElement, elementName, If(elementValue Is Nothing, Nothing, Convert.ToBase64String(elementValue)))
+        AddSimpleElement(currentElement, elementName, If(elementValue Is Nothing, Nothing, System.Convert.ToBase64String(elementValue)))
     End Sub
 
 #End Region

@@ -66,7 +66,7 @@ Public Class VCard
             Dim linkedPicture As Model.LinkedPicture = Me.Contact.LinkedPicture
 
             If linkedPicture IsNot Nothing Then
-                Dim result64 As String = Convert.ToBase64String(linkedPicture.ThumbPicture)
+                Dim result64 As String = System.Convert.ToBase64String(linkedPicture.ThumbPicture)
                 ' The base64 text stays on one line, and the extra blank line ends the encoded
                 ' value.
                 result.Append("PHOTO;TYPE=PNG;ENCODING=BASE64").Append("").Append(":").Append(vbCrLf).Append(result64).Append(vbCrLf).Append(vbCrLf)

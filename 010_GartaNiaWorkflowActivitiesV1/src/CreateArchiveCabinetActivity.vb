@@ -34,7 +34,7 @@ Imports GartaNia.Fundamentals.Enums.WFFundamentalEnums
         If String.IsNullOrEmpty(Data.Name) Then
             validationErrors.Add(System.Workflow.ComponentModel.Compiler.ValidationError.GetNotSetValidationError("ArchiveCabinetName"))
         End If
-        If Not Data.OUFolderLocation.IsValid(WorkflowBasedOnTableId, TableId.OU) Then
+        If Not Data.OUFolderLocation.IsValid(WorkflowBasedOnTableId, Fundamentals.Enums.TableId.OU) Then
             validationErrors.Add(System.Workflow.ComponentModel.Compiler.ValidationError.GetNotSetValidationError("OUFolderLocation"))
         End If
 

@@ -32,7 +32,7 @@ Public Class CreateDepartmentActivity
         If String.IsNullOrEmpty(Data.Name) Then
             validationErrors.Add(System.Workflow.ComponentModel.Compiler.ValidationError.GetNotSetValidationError("DepartmentName"))
         End If
-        If Not Data.DepartmentLocation.IsValid(WorkflowBasedOnTableId, TableId.OU) Then
+        If Not Data.DepartmentLocation.IsValid(WorkflowBasedOnTableId, Fundamentals.Enums.TableId.OU) Then
             validationErrors.Add(System.Workflow.ComponentModel.Compiler.ValidationError.GetNotSetValidationError("DepartmentLocation"))
         End If
 

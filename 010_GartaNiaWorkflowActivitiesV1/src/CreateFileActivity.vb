@@ -35,7 +35,7 @@ Imports GartaNia.Fundamentals.Enums.WFFundamentalEnums
         If String.IsNullOrEmpty(Data.FileName) Then
             validationErrors.Add(System.Workflow.ComponentModel.Compiler.ValidationError.GetNotSetValidationError("FileName"))
         End If
-        If Not Data.IsRelativePath AndAlso Not Data.FileLocation.IsValid(WorkflowBasedOnTableId, TableId.Folder) Then
+        If Not Data.IsRelativePath AndAlso Not Data.FileLocation.IsValid(WorkflowBasedOnTableId, Fundamentals.Enums.TableId.Folder) Then
             validationErrors.Add(System.Workflow.ComponentModel.Compiler.ValidationError.GetNotSetValidationError("FileLocation"))
         End If
         If Data.FileTypeId = 0 Then validationErrors.Add(System.Workflow.ComponentModel.Compiler.ValidationError.GetNotSetValidationError("FileTypeId"))

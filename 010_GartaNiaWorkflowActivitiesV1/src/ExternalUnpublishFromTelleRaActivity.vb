@@ -11,7 +11,7 @@ Public Class ExternalUnpublishFromTelleRaActivity
 
     Public Overrides ReadOnly Property ExternalPublishSiteType As ExternalPublish.ExternalPublishSiteType
         Get
-            Return GartaNia.Fundamentals.Model.ExternalPublish.ExternalPublishSiteType.TelleRa
+            Return GartaNia.Fundamentals.Model.ExternalPublish.ExternalPublishSiteType.TelleRaPortalServer
         End Get
     End Property
 

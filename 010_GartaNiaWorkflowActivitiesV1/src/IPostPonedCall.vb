@@ -5,13 +5,13 @@ Imports System.Workflow.Runtime
 ''' process phases.
 ''' </summary>
 Public Interface IPostPonedCall
-Function PerformCall(ByVal workflowRuntime As WorkflowRuntime) As Boolean
+Function PerformCall(ByVal workflowRuntime As System.Workflow.Runtime.WorkflowRuntime) As Boolean
     ''' <summary>
     ''' Holds the reply from PerformCall for use by ProcessResult.
     ''' </summary>
     Property ExecutionResult As String
 Property IsPerformed As Boolean
-Function ProcessResult(ByVal workflowRuntime As WorkflowRuntime) As Boolean
+Function ProcessResult(ByVal workflowRuntime As System.Workflow.Runtime.WorkflowRuntime) As Boolean
 Property IsProcessed As Boolean
 ReadOnly Property ProcessOnHost As Boolean
 Property Identifier As Guid

@@ -12,10 +12,10 @@ Imports GartaNia.Fundamentals.Enums
     Public Overrides Function GetValidationErrors() As System.Workflow.ComponentModel.Compiler.ValidationError()
         Dim validationErrors As New List(Of System.Workflow.ComponentModel.Compiler.ValidationError)
 
-        If Not Data.ItemToMove.IsValid(WorkflowBasedOnTableId, TableId.OU) Then
+        If Not Data.ItemToMove.IsValid(WorkflowBasedOnTableId, Fundamentals.Enums.TableId.OU) Then
             validationErrors.Add(System.Workflow.ComponentModel.Compiler.ValidationError.GetNotSetValidationError("ItemToMove"))
         End If
-        If Not Data.TargetLocation.IsValid(WorkflowBasedOnTableId, TableId.OU) Then
+        If Not Data.TargetLocation.IsValid(WorkflowBasedOnTableId, Fundamentals.Enums.TableId.OU) Then
 
             validationErrors.Add(System.Workflow.ComponentModel.Compiler.ValidationError.GetNotSetValidationError("TargetLocation"))
         End If

@@ -11,11 +11,11 @@ Imports GartaNia.Fundamentals.Enums
     Public Overrides Function GetValidationErrors() As System.Workflow.ComponentModel.Compiler.ValidationError()
         Dim validationErrors As New List(Of System.Workflow.ComponentModel.Compiler.ValidationError)
 
-        If Not Data.TargetLocation.IsValid(WorkflowBasedOnTableId, TableId.Folder) Then
+        If Not Data.TargetLocation.IsValid(WorkflowBasedOnTableId, Fundamentals.Enums.TableId.Folder) Then
             validationErrors.Add(System.Workflow.ComponentModel.Compiler.ValidationError.GetNotSetValidationError("TargetLocation"))
         End If
 
-        If Not Data.ItemToMove.IsValid(WorkflowBasedOnTableId, TableId.Folder) Then
+        If Not Data.ItemToMove.IsValid(WorkflowBasedOnTableId, Fundamentals.Enums.TableId.Folder) Then
             validationErrors.Add(System.Workflow.ComponentModel.Compiler.ValidationError.GetNotSetValidationError("ItemToMove"))
         End If
 

@@ -39,12 +39,12 @@ Public Class PostPonedSendForm
 
 	End Sub
 
-	Public Overrides Function PerformCall(ByVal workflowRuntime As WorkflowRuntime) As Boolean
+	Public Overrides Function PerformCall(ByVal workflowRuntime As System.Workflow.Runtime.WorkflowRuntime) As Boolean
 		IsPerformed = [Shared].ExecuteAtomicActivity(WorkflowInstanceId.ToString, EventNumber, Data, ExecutionResult)
 		Return IsPerformed
 	End Function
 
-	Public Overrides Function ProcessResult(ByVal workflowRuntime As WorkflowRuntime) As Boolean
+	Public Overrides Function ProcessResult(ByVal workflowRuntime As System.Workflow.Runtime.WorkflowRuntime) As Boolean
 		Throw New Exception("ProcessResult on PostPonedSendForm call should bever be performed")
 	End Function
 
@@ -109,14 +109,14 @@ Public Class PostPonedLog
 
 	End Sub
 
-	Public Overrides Function PerformCall(ByVal workflowRuntime As WorkflowRuntime) As Boolean
+	Public Overrides Function PerformCall(ByVal workflowRuntime As System.Workflow.Runtime.WorkflowRuntime) As Boolean
 		If [Shared].StoreActivityLog(WorkflowInstanceId.ToString, EventNumber, Data, ExecutionResult) Then
 			IsPerformed = True
 		End If
 		Return IsPerformed
 	End Function
 
-	Public Overrides Function ProcessResult(ByVal workflowRuntime As WorkflowRuntime) As Boolean
+	Public Overrides Function ProcessResult(ByVal workflowRuntime As System.Workflow.Runtime.WorkflowRuntime) As Boolean
 		If ActivityQueue.WriteToQueue(workflowRuntime, WorkflowInstanceId, QualifiedName, ExecutionResult, AttemptCount >= 10) Then
 			IsProcessed = True
 		Else
@@ -181,7 +181,7 @@ Public Class PostPonedWorkflowInstanceLog
 
 	End Sub
 
-	Public Overrides Function PerformCall(ByVal workflowRuntime As WorkflowRuntime) As Boolean
+	Public Overrides Function PerformCall(ByVal workflowRuntime As System.Workflow.Runtime.WorkflowRuntime) As Boolean
 		Try
 			[Shared].MarkInstanceAsCompleted(Me.WorkflowInstanceLogWrapper)
 			IsPerformed = True
@@ -192,7 +192,7 @@ Public Class PostPonedWorkflowInstanceLog
 		Return IsPerformed
 	End Function
 
-	Public Overrides Function ProcessResult(ByVal workflowRuntime As WorkflowRuntime) As Boolean
+	Public Overrides Function ProcessResult(ByVal workflowRuntime As System.Workflow.Runtime.WorkflowRuntime) As Boolean
 		Throw New Exception("ProcessResult on PostPonedWorkflowInstanceLog call should never be performed")
 	End Function
 
@@ -282,7 +282,7 @@ Public Class PostPonedExecutionManager
 	''' </summary>
 	''' <param name="workflowRuntime">The host workflowRuntime</param>
 	''' <returns>Manages to perform a call or not.</returns>
-	Public Shared Function ManageNextCall(ByVal workflowRuntime As WorkflowRuntime) As Boolean
+	Public Shared Function ManageNextCall(ByVal workflowRuntime As System.Workflow.Runtime.WorkflowRuntime) As Boolean
 		' First lets find the next call to handle.
 		Dim nextInAQueue As IPostPonedCall = Nothing
 		Dim queueChanged As Boolean = False

@@ -5,12 +5,8 @@ using System.Data;
 using System.Globalization;
 using System.Linq;
 using System.Linq.Expressions;
-using CommonClasses;
-using GartaNia.CommonClasses;
-using GartaNia.Fundamentals.Common.ProcessClasses;
-using GartaNia.JSON;
+using GartaNia.Fundamentals.Model;
 using GartaNia.Workflow.Common;
-using GartaNia.Workflow.DBCommon;
 
 namespace GartaNia.Workflow.ActivitiesV2
 {

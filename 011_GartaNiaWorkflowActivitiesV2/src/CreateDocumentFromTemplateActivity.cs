@@ -1,9 +1,7 @@
 using System;
 using System.Activities;
 
-using GartaNia.Workflow.Activities.UITypeEditors;
 using GartaNia.Workflow.ActivitiesV1;
-using GartaNia.Workflow.Enums;
 using GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common;
 using GartaNia.Workflow.Activities;
 

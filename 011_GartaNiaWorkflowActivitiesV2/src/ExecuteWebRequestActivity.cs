@@ -171,7 +171,7 @@ namespace GartaNia.Workflow.ActivitiesV2
             string parsingErrorMessage = String.Empty;
             try
             {
-                if (ActivityData.ResponceType == ExecuteWebRequestActivityData.ResponseType.Json)
+                if (ActivityData.ResponceType == ExecuteWebRequestActivityData.ResponseType.JSON)
                 {
                     foreach (var keyPair in ActivityData.PropertyPaths)
                     {

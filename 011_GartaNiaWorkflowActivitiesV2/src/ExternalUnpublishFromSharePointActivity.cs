@@ -9,7 +9,7 @@ namespace GartaNia.Workflow.ActivitiesV2
         protected override void BeforeInternalExecute(NativeActivityContext context)
         {
             base.BeforeInternalExecute(context);
-            ActivityData.ActionType = ExternalPublishActivityData.ExternalPublishActionType.UnpublishDocument;
+            ActivityData.ActionType = ExternalPublishActivityData.ExternalPublishActionType.Unpublish;
             ActivityData.ExternalPublishSiteType = ExternalPublishSiteType.SharePoint;
             ActivityData.ResolvedAbsolutePath = ApplyLocalTags(ActivityData.AbsolutePath, context);
         }

@@ -9,8 +9,8 @@ namespace GartaNia.Workflow.ActivitiesV2
         protected override void BeforeInternalExecute(NativeActivityContext context)
         {
             base.BeforeInternalExecute(context);
-            ActivityData.ActionType = ExternalPublishActivityData.ExternalPublishActionType.UnpublishDocument;
-            ActivityData.ExternalPublishSiteType = ExternalPublishSiteType.Tellera;
+            ActivityData.ActionType = ExternalPublishActivityData.ExternalPublishActionType.Unpublish;
+            ActivityData.ExternalPublishSiteType = ExternalPublishSiteType.TelleRaPortalServer;
             ActivityData.ResolvedAbsolutePath = ApplyLocalTags(ActivityData.AbsolutePath, context);
         }
 

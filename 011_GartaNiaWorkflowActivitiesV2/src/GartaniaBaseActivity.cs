@@ -12,10 +12,8 @@ using System.Reflection;
 using System.Xml.Linq;
 using GartaNia.Fundamentals;
 using GartaNia.Fundamentals.Enums.Workflow;
-using GartaNia.Helper;
 using GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common;
 using GartaNia.Workflow.Common;
-using Document = CommonClasses.Document;
 
 namespace GartaNia.Workflow.ActivitiesV2
 {
@@ -186,7 +184,7 @@ namespace GartaNia.Workflow.ActivitiesV2
                             if (DateTime.Today.Subtract(date).Days > 7)
                             {
                                 string errorMessage = string.Empty;
-                                GartaNia.Helper.File.DeleteFile(file, ref errorMessage);
+                                GartaNia.Fundamentals.Functions.File.DeleteFile(file, ref errorMessage);
                             }
                         }
                     }

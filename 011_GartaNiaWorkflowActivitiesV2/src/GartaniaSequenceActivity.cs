@@ -4,7 +4,6 @@ using System.Collections.Generic;
 using System.Collections.ObjectModel;
 using System.ComponentModel;
 using GartaNia.Workflow.Activities;
-using GartaNia.Fundamentals.Enums.Helpers;
 using System.Activities.Statements;
 
 namespace GartaNia.Workflow.ActivitiesV2

@@ -1,11 +1,9 @@
 using System;
 using System.Collections.Generic;
 using System.Activities;
-using GartaNia.Workflow.Enums;
 using GartaNia.Workflow.Common;
 using System.Xml.Serialization;
 using GartaNia.Workflow.ActivitiesV1;
-using GartaNia.Workflow.NativeActivities.Forms;
 using GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common;
 using GartaNia.Workflow.Activities;
 

@@ -3,9 +3,7 @@ using System;
 using System.Activities;
 using System.Xml.Serialization;
 using GartaNia.Workflow.ActivitiesV1;
-using GartaNia.Workflow.NativeActivities;
 using GartaNia.Workflow.Activities;
-using GartaNia.Workflow.EventServices.Common;
 
 namespace GartaNia.Workflow.ActivitiesV2
 {

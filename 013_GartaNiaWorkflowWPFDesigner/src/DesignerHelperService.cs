@@ -10,7 +10,8 @@ using GartaNia.Workflow.WPFDesigner.Designers;
 using GartaNia.Workflow.Activities;
 using GartaNia.Fundamentals.Model;
 using System.IO;
-using SharedControls;
+using File = System.IO.File;
+using Activity = System.Activities.Activity;
 
 namespace GartaNia.Workflow.WPFDesigner
 {
@@ -42,7 +43,7 @@ namespace GartaNia.Workflow.WPFDesigner
         /// <param name="designer">The workflow designer instance.</param>
         /// <param name="provider">The provided provider.</param>
         /// <param name="isTrackingMode">False, if the user currently edits the workflow. True, if the user views a tracking instance.</param>
-        public DesignerHelperService(WorkflowDesigner designer, Provider provider, bool isTrackingMode)
+        public DesignerHelperService(WorkflowDesigner designer, Provider provider, bool isTrackingMode = false)
         {
             this.Designer = designer;
             this.Provider = provider;
@@ -116,7 +117,7 @@ namespace GartaNia.Workflow.WPFDesigner
         {
             // The folder has to exist before any image is saved into it, since Save does not
             // create missing directories.
-            GartaNia.Functions.File.CheckExistsOrCreateFolder(DesignerHelperService.ReadOnlyFolderName);
+            GartaNia.Fundamentals.Functions.Folder.CheckExistsOrCreateFolder(DesignerHelperService.ReadOnlyFolderName);
             string path;
 
             path = Path.Combine(DesignerHelperService.ReadOnlyFolderName, "DocumentFromTemplate_16x16.png");

@@ -1,4 +1,3 @@
-using GartaNia.CommonClasses;
 using GartaNia.Fundamentals;
 using GartaNia.Fundamentals.Enums;
 using GartaNia.Fundamentals.Functions.IO;
@@ -27,6 +26,7 @@ using System.Windows.Input;
 using System.Windows.Interop;
 using System.Xml;
 using Label = GartaNia.Fundamentals.Label;
+using Activity = System.Activities.Activity;
 
 namespace GartaNia.Workflow.WPFDesigner
 {

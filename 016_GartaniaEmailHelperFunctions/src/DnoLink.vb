@@ -19,21 +19,21 @@ Public Class DnoLink
 
     ''' <summary>
     ''' The parameter is ByRef: an unhandled value also overwrites the caller's variable with -1.
-    ''' With webUse set, View maps to SlideShow.
+    ''' With webUse set, View maps to StartSlideShow.
     ''' </summary>
     Public Shared Function GetShortCutActionString(ByRef shortCutActionType As Setting.SettingDropDownItemNew, Optional ByVal webUse As Boolean = False) As TypeDNOShortcutAction
         Select Case shortCutActionType
-            Case Setting.SettingDropDownItemNew.ShortCutActionLocate
+            Case Setting.SettingDropDownItemNew.Locate
                 Return TypeDNOShortcutAction.Locate
-            Case Setting.SettingDropDownItemNew.ShortCutActionView
+            Case Setting.SettingDropDownItemNew.View
                 If Not webUse Then
                     Return TypeDNOShortcutAction.View
                 Else
                     ' "slideshow"
-                    Return TypeDNOShortcutAction.SlideShow
+                    Return TypeDNOShortcutAction.StartSlideShow
                 End If
 
-            Case Setting.SettingDropDownItemNew.ShortCutActionProperties
+            Case Setting.SettingDropDownItemNew.Properties
                 Return TypeDNOShortcutAction.Properties
             Case Else
                 ' This writes back to the caller's variable, so after an unhandled value it holds
@@ -175,7 +175,7 @@ Public Class DnoLink
             itemNode.SetAttribute("action", SHORTCUT_ACTION_PROPERTIES)
         ElseIf actionType = TypeDNOShortcutAction.View Then
             itemNode.SetAttribute("action", SHORTCUT_ACTION_VIEW)
-        ElseIf actionType = TypeDNOShortcutAction.LocateInMaillistTab Then
+        ElseIf actionType = TypeDNOShortcutAction.MailListTab Then
             itemNode.SetAttribute("action", SHORTCUT_ACTION_LOCATE_IN_MAILLIST_TAB)
         ElseIf actionType = TypeDNOShortcutAction.StartSlideShow Then
             itemNode.SetAttribute("action", SHORTCUT_ACTION_START_SLIDE_SHOW)

@@ -56,7 +56,7 @@ Public Class EmailDocumentFlowActionAssigned
 
     Protected Overrides ReadOnly Property LastRowText As String
         Get
-            Dim TaskURL As String = GetAssignedToMeTasksURL(Notification.NotificationFolder.FolderTypes.GartaNia_Tasks)
+            Dim TaskURL As String = GetAssignedToMeTasksURL(NotificationFolder.FolderTypes.AssignedToMe)
             Return Label.GetLabel("@DocFlow_OpenCompleteTaskList", User.Language, {TaskURL})
         End Get
     End Property
@@ -148,7 +148,7 @@ Public Class EmailDocumentFlowActionAssigned
                 Else
                     Me.AddDataHtml(tblr, DocumentTitle)
                 End If
-                If General.IsDateRealDate(DocumentFlow.DueDate) Then
+                If GartaNia.Fundamentals.General.IsDateRealDate(DocumentFlow.DueDate) Then
                     ' Compares calendar days only, so a flow due today passes False at any hour
                     ' and one due yesterday passes True.
                     If DocumentFlow.DueDate.Date < Date.Now.Date Then

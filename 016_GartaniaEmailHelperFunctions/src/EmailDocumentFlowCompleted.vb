@@ -37,7 +37,7 @@ Public Class EmailDocumentFlowCompleted
 
     Protected Overrides ReadOnly Property LastRowText As String
         Get
-            Dim TaskURL As String = GetCompletedStartedByMeTasksURL(DocumentFlowFolder.FolderTypes.DocentFlow_Completed)
+            Dim TaskURL As String = GetCompletedStartedByMeTasksURL(DocumentFlowFolder.FolderTypes.Completed)
             Return Label.GetLabel("@DocumentFlow_SeeCompleteListOfCompletedFlows", User.Language, {TaskURL})
         End Get
     End Property
@@ -106,7 +106,7 @@ Public Class EmailDocumentFlowCompleted
             End If
 
             ' -- DueDate.
-            If General.IsDateRealDate(DocumentFlow.DueDate) Then
+            If GartaNia.Fundamentals.General.IsDateRealDate(DocumentFlow.DueDate) Then
                 ' Compares calendar days only: a flow due today passes False and one due yesterday
                 ' passes True. This runs only when IsDateRealDate accepts the date; otherwise a
                 ' placeholder is written.

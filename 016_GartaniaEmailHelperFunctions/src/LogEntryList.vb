@@ -138,7 +138,7 @@ Public Class LogEntryList
         Try
             ' Starts False, so the file check always runs.
             Dim appendAdditionalInformation As Boolean
-            If Not appendAdditionalInformation Then appendAdditionalInformation = General.Debug_CheckExistsDebugFile("DEBUG_12015302.txt")
+            If Not appendAdditionalInformation Then appendAdditionalInformation = GartaNia.Fundamentals.Model.General.Debug_CheckExistsDebugFile("DEBUG_12015302.txt")
             If appendAdditionalInformation Then
                 Dim SB As New Text.StringBuilder
 
@@ -147,7 +147,7 @@ Public Class LogEntryList
                 Dim strComputer As String = String.Empty
 
                 ' The computer line is added only when the lookup succeeds.
-                If General.Debug_GetHostNameAndIPAddress(hostName, ipadress) Then
+                If GartaNia.Fundamentals.Model.General.Debug_GetHostNameAndIPAddress(hostName, ipadress) Then
                     strComputer = String.Format("HostName: {0}; IPAddress: {1}", hostName, ipadress)
                 End If
 

@@ -145,7 +145,7 @@ End Property
     Public Property UpdateResult As ImportResult
     Public Property OneDriveUpdateStatusImage As Bitmap
     Public Property UpdateError As String
-    Public Property SmallThumbnail As Image
+    Public Property SmallThumbnail As System.Drawing.Image
 #End Region
     Sub New(graphClient As GraphServiceClient, sourceItem As DriveItem)
         Me.GraphClient = graphClient

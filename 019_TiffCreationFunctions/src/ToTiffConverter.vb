@@ -75,7 +75,7 @@ Public Class ToTiffConverter
                     ' ConvertMsg renders to a counter-numbered TIFF in the result folder, and
                     ' that file is then moved to the requested name. File.Move throws if the
                     ' target already exists, and this method then returns False.
-                    IO.File.Move(LastCreatedTiffFile, resultFileName)
+                    System.IO.File.Move(LastCreatedTiffFile, resultFileName)
                 End If
                 Return res
             ElseIf buf.EndsWith(".pptx") Then
@@ -337,8 +337,8 @@ Public Class ToTiffConverter
             ' Access the calendar, the start date and the finish date of the first task.
             Dim firstTask As Aspose.Tasks.Task = t.RootTask.Children.GetById(1)
             Dim taskCalendar As Aspose.Tasks.Calendar = firstTask.Get(Tsk.Calendar)
-            Dim startDate As DateTime = firstTask.Get(Tsk.Start)
-            Dim stopDate As DateTime = firstTask.Get(Tsk.Finish)
+            Dim startDate As Date = firstTask.Get(Tsk.Start)
+            Dim stopDate As Date = firstTask.Get(Tsk.Finish)
             ' Render the image using ImageSaveOptions class. You can also fit content
             ' that will let you fit the text based on the size of the image.
             ' Rolling up the Gantt chart can be done using RollUpGanttBars.
@@ -354,7 +354,7 @@ Public Class ToTiffConverter
         End Using
     End Sub
 
-    Private Shared Function ToCustomDateFormat(ByVal convertDate As DateTime) As String
+    Private Shared Function ToCustomDateFormat(ByVal convertDate As Date) As String
         Dim day As String = String.Empty
 
         ' Uses the English DayOfWeek name whatever the culture. A Monday, day 5, month 3 gives
@@ -419,7 +419,7 @@ Public Class ToTiffConverter
             Finally
                 ' The temporary .mht is removed whether rendering succeeded or failed. On
                 ' failure the method returns before any attachment is processed.
-                DeleteFile(additionSourceFileName, "")
+                GartaNia.Fundamentals.Functions.File.DeleteFile(additionSourceFileName, "")
             End Try
 
             'If true - process attachments of a message
@@ -437,7 +437,7 @@ Public Class ToTiffConverter
                         ' If the full path is still over 255 characters, the attachment is
                         ' given a GUID name with its extension kept.
                         If additionalSourceFileName.Length > 255 Then
-                            Dim extension = IO.Path.GetExtension(RemoveIllegalSymbols(buf))
+                            Dim extension = System.IO.Path.GetExtension(RemoveIllegalSymbols(buf))
                             additionalSourceFileName = resultPath & "\" & Guid.NewGuid.ToString & extension
                         End If
                         'If no html in attachment
@@ -468,7 +468,7 @@ Public Class ToTiffConverter
                             Try
                                 ' A failed delete of the saved attachment copy is recorded in
                                 ' Exceptions and does not stop the loop.
-                                IO.File.Delete(additionalSourceFileName)
+                                System.IO.File.Delete(additionalSourceFileName)
                             Catch ex As Exception
                                 Me._InnerExceptions += ex.Message
                             End Try
@@ -539,7 +539,7 @@ Public Class ToTiffConverter
             bmp.Save(stream, ImageFormat.Tiff)
 
             Dim img As System.Drawing.Image = System.Drawing.Image.FromStream(stream)
-            Dim tiffCodecInfo As Imaging.ImageCodecInfo = GetEncoderInfo("image/tiff")
+            Dim tiffCodecInfo As System.Drawing.Imaging.ImageCodecInfo = GetEncoderInfo("image/tiff")
 
             Dim EncoderParams As System.Drawing.Imaging.EncoderParameters = New System.Drawing.Imaging.EncoderParameters(2)
             ' 2 is EncoderValue.CompressionLZW and 18 is EncoderValue.MultiFrame. This Save
@@ -583,10 +583,10 @@ Public Class ToTiffConverter
     ''' <summary>
     ''' Returns Nothing when no installed encoder matches the MIME type.
     ''' </summary>
-    Private Shared Function GetEncoderInfo(ByVal mimeType As String) As Imaging.ImageCodecInfo
+    Private Shared Function GetEncoderInfo(ByVal mimeType As String) As System.Drawing.Imaging.ImageCodecInfo
         Dim j As Integer
-        Dim encoders As Imaging.ImageCodecInfo()
-        encoders = Imaging.ImageCodecInfo.GetImageEncoders()
+        Dim encoders As System.Drawing.Imaging.ImageCodecInfo()
+        encoders = System.Drawing.Imaging.ImageCodecInfo.GetImageEncoders()
         For j = 0 To encoders.Length - 1
             If encoders(j).MimeType = mimeType Then
                 Return encoders(j)

@@ -4,6 +4,7 @@ Imports System.Workflow.ComponentModel
 Public Interface IGartaNiaActivity
     ReadOnly Property Workflow As SequentialWorkflowActivity
     ReadOnly Property ActivityName As String
+    ReadOnly Property WorkflowBasedOnTableId As Integer
 End Interface
 
 Public Interface IGartaNiaEventActivity

@@ -176,7 +176,7 @@ Public Class SharedGartaNiaWebService
         Catch ex As Exception
             ' Every failure, including a rejected path, is logged and swallowed, and the
             ' caller gets no signal.
-            WriteLog(ex, Diagnostics.EventLogEntryType.Error)
+            WriteLog(ex, EventLogEntryType.Error)
         End Try
     End Sub
 

@@ -8,10 +8,10 @@ Public Class FileShortcut
     ''' </summary>
     Public Shared Function GetShortcutTargetFile(ByVal shortcutFilename As String) As String
         Try
-            If Not File.Exists(shortcutFilename) Then Return String.Empty
+            If Not IO.File.Exists(shortcutFilename) Then Return String.Empty
             If Not shortcutFilename.EndsWith(".lnk", StringComparison.OrdinalIgnoreCase) Then Return String.Empty
 
-            Dim fileBytes() As Byte = File.ReadAllBytes(shortcutFilename)
+            Dim fileBytes() As Byte = IO.File.ReadAllBytes(shortcutFilename)
 
             ' Validate shortcut file size and the ShellLinkHeader size field
             If fileBytes.Length < &H4C Then Return String.Empty

@@ -37,7 +37,7 @@ Public Class OSMRU
 
                 For Each filePath In filePaths
                     ' See if this is a .lnk file
-                    If File.GetAttributes(filePath) <> FileAttributes.Directory Then
+                    If IO.File.GetAttributes(filePath) <> FileAttributes.Directory Then
                         Dim realFilePath As String = ""
                         Try
                             realFilePath = FileShortcut.GetShortcutTargetFile(filePath)
@@ -144,9 +144,9 @@ Public Class OSMRU
         ' not require the .lnk name. Any failure gives an empty string.
         Try
             ' check that the shortcut exists         
-            If Not File.Exists(strPath) Then Return String.Empty
+            If Not IO.File.Exists(strPath) Then Return String.Empty
 
-            Dim fileBytes() As Byte = File.ReadAllBytes(strPath)
+            Dim fileBytes() As Byte = IO.File.ReadAllBytes(strPath)
             ' validate shortcut file size and the ShellLinkHeader size field   
 
             If fileBytes.Length < &H4C Then Return String.Empty

@@ -307,7 +307,7 @@ Public Class PdfConvertor
 
         ' The trace block has its own empty Catch, so tracing can never stop a conversion.
         Try
-            If General.Debug_CheckExistsDebugFile("DEBUG_110739.txt") Then
+            If Model.General.Debug_CheckExistsDebugFile("DEBUG_110739.txt") Then
                 Dim debugSb As New StringBuilder
                 debugSb.AppendLine("~~~~~~~~~~ PdfConveror.GetPdfDocument ~~~~~~~~~~")
                 debugSb.AppendLine($"fileName: {fileName}")
@@ -511,7 +511,7 @@ Public Class PdfConvertor
 
         Finally
             Try
-                If General.Debug_CheckExistsDebugFile("DEBUG_110739.txt") Then
+                If Model.General.Debug_CheckExistsDebugFile("DEBUG_110739.txt") Then
                     Dim msg As String = "~~~~~~~~~~ PdfConveror.GetPdfDocument (Finally) ~~~~~~~~~~"
                     If Not String.IsNullOrEmpty(pdfPath) Then msg &= $"{vbNewLine}pdfPath: {pdfPath}" Else msg &= $"{vbNewLine}pdfPath: Is null"
                     Debug_Track(msg)
@@ -810,7 +810,7 @@ Public Class PdfConvertor
     Private Shared Sub Debug_Track(ByVal msg As String)
         Try
             If String.IsNullOrEmpty(msg) Then Return
-            General.Debug_CheckExistsDebugFileAndTrackToIt(msg, "DEBUG_110739.txt")
+            Model.General.Debug_CheckExistsDebugFileAndTrackToIt(msg, "DEBUG_110739.txt")
         Catch ex As Exception
 
         End Try

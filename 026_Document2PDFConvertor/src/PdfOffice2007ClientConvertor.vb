@@ -238,19 +238,19 @@ Public Class PdfOffice2007ClientConvertor
         Dim ReturnValue As String = String.Empty
         ' This is read outside the Try, so a missing file or unset path throws out of Convert
         ' instead of being returned as text and retried.
-        Dim Attributes As FileAttributes = File.GetAttributes(Me.DocumentPath)
+        Dim Attributes As FileAttributes = System.IO.File.GetAttributes(Me.DocumentPath)
         Try
 
             ' The read-only flag is cleared so Office can open the file. The Finally puts the
             ' original attributes back on every attempt, even when the conversion throws.
             If Attributes And FileAttributes.ReadOnly Then
-                File.SetAttributes(Me.DocumentPath, Attributes And Not FileAttributes.ReadOnly)
+                System.IO.File.SetAttributes(Me.DocumentPath, Attributes And Not FileAttributes.ReadOnly)
             End If
             DoConversion()
         Catch ex As Exception
             ReturnValue = ex.ToString
         Finally
-            File.SetAttributes(Me.DocumentPath, Attributes)
+            System.IO.File.SetAttributes(Me.DocumentPath, Attributes)
         End Try
 
         Return ReturnValue

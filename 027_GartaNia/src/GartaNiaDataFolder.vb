@@ -5,4 +5,7 @@ Public Enum GartaNiaDataFolder
     WorkflowAssemblies = 1
     GartaNiaReader = 2
     Temp = 3
+    ' Further members that callers use, numbered after the last value in order of first use.
+    Workflows = 4
+    UserSetting = 5
 End Enum

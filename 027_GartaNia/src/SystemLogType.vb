@@ -24,4 +24,7 @@ Public Enum SystemLogType
     GartaNia_Workflow_Studio = 16
     SigningMonitoringLicense = 17
     GartaniaSearchHost = 18
+    ' Further members that callers use, numbered after the last value in order of first use.
+    WorkflowStudio = 19
+    [Error] = 20
 End Enum

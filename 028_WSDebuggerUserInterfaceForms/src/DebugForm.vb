@@ -453,7 +453,7 @@ Public Class DebugForm
 
     End Sub
 
-    Private Sub HighlightEqualJobsCheckBox_CheckedChanged(ByVal sender As System.Object, ByVal e As EventArgs)
+    Private Sub HighlightEqualJobsCheckBox_CheckedChanged(ByVal sender As System.Object, ByVal e As EventArgs) Handles HighlightEqualJobsCheckBox.CheckedChanged
         ' Unchecking restores the default colour; checking reapplies the highlight for the
         ' current selection.
         If Not HighlightEqualJobsCheckBox.Checked Then

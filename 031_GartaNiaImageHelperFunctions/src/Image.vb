@@ -518,8 +518,8 @@ Public Class Image
         ' open, and overwriting it would fail. Callers must not use img after this call.
         img.Dispose()
 
-        File.Copy(derivanate, sourcepath, True)
-        File.Delete(derivanate)
+        IO.File.Copy(derivanate, sourcepath, True)
+        IO.File.Delete(derivanate)
 
     End Sub
 
@@ -529,8 +529,8 @@ Public Class Image
         img.Save(derivanate)
         img.Dispose()
 
-        File.Copy(derivanate, sourcepath, True)
-        File.Delete(derivanate)
+        IO.File.Copy(derivanate, sourcepath, True)
+        IO.File.Delete(derivanate)
 
     End Sub
 

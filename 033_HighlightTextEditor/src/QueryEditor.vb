@@ -464,7 +464,7 @@ Public Class QueryEditor
 
             For Each key As String In CustomKeyList
 
-                workFlowProperty = New WorkflowProperty(key)
+                workFlowProperty = New WorkflowProperty(key, Nothing)
 
                 AppendKeyXmlNode(xmlDocument, wfpropertiesKeyWordXmlNode, workFlowProperty.GetTag)
 

@@ -5,16 +5,16 @@ Imports GartaNia.Fundamentals.Model
 ''' ClearCache empties it.
 ''' </summary>
 Public Class AgendaCommitteeCache
-    Private Shared _AgendaCommitteeCache As GartaNiaDictionary(Of Integer, Agenda.Committee)
-    Public Shared Property AgendaCommitteeCache() As GartaNiaDictionary(Of Integer, Agenda.Committee)
+    Private Shared _AgendaCommitteeCache As GartaNiaDictionary(Of Integer, Fundamentals.Model.Agenda.Committee)
+    Public Shared Property AgendaCommitteeCache() As GartaNiaDictionary(Of Integer, Fundamentals.Model.Agenda.Committee)
         Get
             If _AgendaCommitteeCache Is Nothing Then
-                _AgendaCommitteeCache = New GartaNiaDictionary(Of Integer, Agenda.Committee)
+                _AgendaCommitteeCache = New GartaNiaDictionary(Of Integer, Fundamentals.Model.Agenda.Committee)
             End If
 
             Return _AgendaCommitteeCache
         End Get
-        Set(value As GartaNiaDictionary(Of Integer, Agenda.Committee))
+        Set(value As GartaNiaDictionary(Of Integer, Fundamentals.Model.Agenda.Committee))
             _AgendaCommitteeCache = value
         End Set
     End Property
@@ -23,11 +23,11 @@ Public Class AgendaCommitteeCache
         _AgendaCommitteeCache = Nothing
     End Sub
 
-    Public Shared Function LoadAgendaCommitteeById(provider As Provider, agendaCommitteeId As Integer) As Agenda.Committee
+    Public Shared Function LoadAgendaCommitteeById(provider As Provider, agendaCommitteeId As Integer) As Fundamentals.Model.Agenda.Committee
         If AgendaCommitteeCache.ContainsKey(agendaCommitteeId) Then
             Return AgendaCommitteeCache(agendaCommitteeId)
         Else
-            Dim result As Agenda.Committee = Agenda.Committee.LoadById(provider, agendaCommitteeId)
+            Dim result As Fundamentals.Model.Agenda.Committee = Fundamentals.Model.Agenda.Committee.LoadById(provider, agendaCommitteeId)
             ' Only found committees are stored, so an unknown id goes back to LoadById on every
             ' call. The entry is keyed by result.Id.
             If result IsNot Nothing Then

@@ -6,16 +6,16 @@ Imports GartaNia.Fundamentals.Model
 ''' </summary>
 Public Class AgendaCommitteeMemberCache
 #Region "   Properties"
-    Private Shared _CommitteeMemberCache As GartaNiaDictionary(Of Integer, GartaNiaObjectList(Of Agenda.CommitteeMember))
-    Private Shared Property CommitteeMemberCache() As GartaNiaDictionary(Of Integer, GartaNiaObjectList(Of Agenda.CommitteeMember))
+    Private Shared _CommitteeMemberCache As GartaNiaDictionary(Of Integer, GartaNiaObjectList(Of Fundamentals.Model.Agenda.CommitteeMember))
+    Private Shared Property CommitteeMemberCache() As GartaNiaDictionary(Of Integer, GartaNiaObjectList(Of Fundamentals.Model.Agenda.CommitteeMember))
         Get
             If _CommitteeMemberCache Is Nothing Then
-                _CommitteeMemberCache = New GartaNiaDictionary(Of Integer, GartaNiaObjectList(Of Agenda.CommitteeMember))
+                _CommitteeMemberCache = New GartaNiaDictionary(Of Integer, GartaNiaObjectList(Of Fundamentals.Model.Agenda.CommitteeMember))
             End If
 
             Return _CommitteeMemberCache
         End Get
-        Set(value As GartaNiaDictionary(Of Integer, GartaNiaObjectList(Of Agenda.CommitteeMember)))
+        Set(value As GartaNiaDictionary(Of Integer, GartaNiaObjectList(Of Fundamentals.Model.Agenda.CommitteeMember)))
             _CommitteeMemberCache = value
         End Set
     End Property
@@ -26,14 +26,14 @@ Public Class AgendaCommitteeMemberCache
         _CommitteeMemberCache = Nothing
     End Sub
 
-    Public Shared Function LoadByCommitteeId(provider As Provider, committeeId As Integer) As GartaNiaObjectList(Of Agenda.CommitteeMember)
+    Public Shared Function LoadByCommitteeId(provider As Provider, committeeId As Integer) As GartaNiaObjectList(Of Fundamentals.Model.Agenda.CommitteeMember)
         If CommitteeMemberCache.ContainsKey(committeeId) Then
             Return CommitteeMemberCache(committeeId)
         Else
-            Dim result As GartaNiaObjectList(Of Agenda.CommitteeMember) = Agenda.CommitteeMember.LoadByCommitteeId(provider, committeeId)
+            Dim result As GartaNiaObjectList(Of Fundamentals.Model.Agenda.CommitteeMember) = Fundamentals.Model.Agenda.CommitteeMember.LoadByCommitteeId(provider, committeeId)
             ' A null load is stored as an empty list, so a committee without members is queried
             ' once and callers can always iterate the result.
-            If result Is Nothing Then result = New GartaNiaObjectList(Of Agenda.CommitteeMember)
+            If result Is Nothing Then result = New GartaNiaObjectList(Of Fundamentals.Model.Agenda.CommitteeMember)
             CommitteeMemberCache.Add(committeeId, result)
             Return result
         End If

@@ -60,8 +60,8 @@ Public Class AgendaCommitteeUserCache
         Else
             Dim result As New GartaNiaObjectList(Of Users.User)
 
-            Dim committeeMemberList As GartaNiaObjectList(Of Agenda.CommitteeMember) = AgendaCommitteeMemberCache.LoadByCommitteeId(provider, committeeId)
-            For Each committeeMember As Agenda.CommitteeMember In committeeMemberList
+            Dim committeeMemberList As GartaNiaObjectList(Of Fundamentals.Model.Agenda.CommitteeMember) = AgendaCommitteeMemberCache.LoadByCommitteeId(provider, committeeId)
+            For Each committeeMember As Fundamentals.Model.Agenda.CommitteeMember In committeeMemberList
                 ' Direct members count only with a UserId above zero and a non-empty RoleString.
                 ' Group members in the second loop need no role.
                 If committeeMember.UserId > 0 Then
@@ -79,7 +79,7 @@ Public Class AgendaCommitteeUserCache
 
             ' Group users are added after direct members, so a user who is both keeps the position
             ' of the direct entry.
-            For Each committeeMember As Agenda.CommitteeMember In committeeMemberList
+            For Each committeeMember As Fundamentals.Model.Agenda.CommitteeMember In committeeMemberList
                 If committeeMember.GroupId > 0 Then
                     Dim [Group] = UserGroupCache.LoadByGroupId(provider, committeeMember.GroupId)
                     If [Group] IsNot Nothing AndAlso [Group].Users IsNot Nothing AndAlso [Group].Users.Count > 0 Then

@@ -6,16 +6,16 @@ Imports GartaNia.Fundamentals.Model
 ''' </summary>
 Public Class AgendaMeetingMemberCache
 #Region "   Properties"
-    Private Shared _MeetingMemberCache As GartaNiaDictionary(Of Integer, GartaNiaObjectList(Of Agenda.AgendaMeetingMember))
-    Private Shared Property MeetingMemberCache() As GartaNiaDictionary(Of Integer, GartaNiaObjectList(Of Agenda.AgendaMeetingMember))
+    Private Shared _MeetingMemberCache As GartaNiaDictionary(Of Integer, GartaNiaObjectList(Of Fundamentals.Model.Agenda.AgendaMeetingMember))
+    Private Shared Property MeetingMemberCache() As GartaNiaDictionary(Of Integer, GartaNiaObjectList(Of Fundamentals.Model.Agenda.AgendaMeetingMember))
         Get
             If _MeetingMemberCache Is Nothing Then
-                _MeetingMemberCache = New GartaNiaDictionary(Of Integer, GartaNiaObjectList(Of Agenda.AgendaMeetingMember))
+                _MeetingMemberCache = New GartaNiaDictionary(Of Integer, GartaNiaObjectList(Of Fundamentals.Model.Agenda.AgendaMeetingMember))
             End If
 
             Return _MeetingMemberCache
         End Get
-        Set(value As GartaNiaDictionary(Of Integer, GartaNiaObjectList(Of Agenda.AgendaMeetingMember)))
+        Set(value As GartaNiaDictionary(Of Integer, GartaNiaObjectList(Of Fundamentals.Model.Agenda.AgendaMeetingMember)))
             _MeetingMemberCache = value
         End Set
     End Property
@@ -26,14 +26,14 @@ Public Class AgendaMeetingMemberCache
         AgendaMeetingMemberCache._MeetingMemberCache = Nothing
     End Sub
 
-    Public Shared Function LoadByMeetingId(provider As Provider, meetingId As Integer) As GartaNiaObjectList(Of Agenda.AgendaMeetingMember)
+    Public Shared Function LoadByMeetingId(provider As Provider, meetingId As Integer) As GartaNiaObjectList(Of Fundamentals.Model.Agenda.AgendaMeetingMember)
         If MeetingMemberCache.ContainsKey(meetingId) Then
             Return MeetingMemberCache(meetingId)
         Else
-            Dim result As GartaNiaObjectList(Of Agenda.AgendaMeetingMember) = Agenda.AgendaMeetingMember.LoadByMeetingId(provider, meetingId)
+            Dim result As GartaNiaObjectList(Of Fundamentals.Model.Agenda.AgendaMeetingMember) = Fundamentals.Model.Agenda.AgendaMeetingMember.LoadByMeetingId(provider, meetingId)
             ' A null load becomes a cached empty list, so a meeting without members is not queried
             ' again until ClearCache and callers always receive a list.
-            If result Is Nothing Then result = New GartaNiaObjectList(Of Agenda.AgendaMeetingMember)
+            If result Is Nothing Then result = New GartaNiaObjectList(Of Fundamentals.Model.Agenda.AgendaMeetingMember)
             MeetingMemberCache.Add(meetingId, result)
             Return result
         End If

@@ -33,10 +33,10 @@ Public Class CacheCleaner
         DocumentFlowResponseTypeCache.ClearCacheDocumentFlowResponseTypeList()
 
         'Permission
-        Permission.Permission.ClearCache()
+        Fundamentals.Model.Permission.Permission.ClearCache()
         AgendaPemissionCache.Clear()
         AgendaViewCache.ClearCache()
-        GeneralPermissionCache.Clear()
+        P.Clear()
         ReportPermissionCache.Clear()
 
         'AgendaTemplates

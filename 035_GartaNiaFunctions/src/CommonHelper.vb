@@ -25,7 +25,7 @@ Public Class CommonHelper
     ''' <param name="provider">GartaNia user provider</param>
     ''' <param name="document">The agenda item document</param>
     ''' <returns></returns>
-    Public Shared Function HasViewPermissionOnAgendaItem(provider As Provider, document As Document) As Boolean
+    Public Shared Function HasViewPermissionOnAgendaItem(provider As Provider, document As Fundamentals.Model.Document) As Boolean
 
         ' Any folder type not listed below leaves this False, so unknown folders deny viewing.
         Dim hasViewPermission As Boolean = False
@@ -66,7 +66,7 @@ Public Class CommonHelper
         ' Fails if either the signature does not match or the expiry is past. An unparseable
         ' expiry string makes Convert.ToDateTime throw instead of returning False. A trailing "Z"
         ' is read as UTC, and ToUniversalTime brings the parsed local time back to UTC.
-        If Not New ScryptEncoder().Compare(expectedValue, sig) OrElse System.DateTime.UtcNow > Convert.ToDateTime(expireDateString).ToUniversalTime Then
+        If Not New ScryptEncoder().Compare(expectedValue, sig) OrElse System.DateTime.UtcNow > System.Convert.ToDateTime(expireDateString).ToUniversalTime Then
             Return False
         End If
 
@@ -153,7 +153,7 @@ Public Class CommonHelper
     Public Shared Function GetDocumentGarretraString(versionId As Integer, versionGuid As String, Optional dnApiUserId As Integer = 0, Optional fromDnApi As Boolean = False) As String
 
         ' The setting is applied with AddMinutes below, so its value counts as minutes.
-        Dim expireAfterSeconds As Integer = CType(CurrentSettingValues(SettingEnum.DocumentLinkGarretraTimeInMinutes), IntegerValue).Value
+        Dim expireAfterSeconds As Integer = CType(Settings.AllSettings(SettingEnum.DocumentLinkGarretraTimeInMinutes).Value, IntegerValue).Value
 
         Dim documentVersionId As Integer = versionId
         Dim encoder As ScryptEncoder = New ScryptEncoder()

@@ -8,14 +8,14 @@ Imports CommonEnums
 ''' </summary>
 Public Class CustomFieldsCache
 
-    Private Shared _CustomFieldsCache As Dictionary(Of Integer, GartaNiaDictionary(Of String, [Field]))
+    Private Shared _CustomFieldsCache As Dictionary(Of Integer, GartaNiaDictionary(Of String, Fundamentals.Model.MetaForms.Field))
 
-    Private Shared ReadOnly Property gv As Dictionary(Of Integer, GartaNiaDictionary(Of String, [Field]))
+    Private Shared ReadOnly Property gv As Dictionary(Of Integer, GartaNiaDictionary(Of String, Fundamentals.Model.MetaForms.Field))
         Get
             ' Created on first access, and again after ClearCache, so callers never see a
             ' Nothing dictionary.
             If _CustomFieldsCache Is Nothing Then
-                _CustomFieldsCache = New Dictionary(Of Integer, GartaNiaDictionary(Of String, [Field]))
+                _CustomFieldsCache = New Dictionary(Of Integer, GartaNiaDictionary(Of String, Fundamentals.Model.MetaForms.Field))
             End If
 
             Return _CustomFieldsCache
@@ -26,12 +26,12 @@ Public Class CustomFieldsCache
     ''' On a miss this loads from the provider and stores the result even when it is Nothing. A
     ''' form that loaded Nothing is then not fetched again until ClearCache.
     ''' </summary>
-    Public Shared ReadOnly Property CustomFields(provider As Provider, formId As Integer) As GartaNiaDictionary(Of String, [Field])
+    Public Shared ReadOnly Property CustomFields(provider As Provider, formId As Integer) As GartaNiaDictionary(Of String, Fundamentals.Model.MetaForms.Field)
         Get
             If gv.ContainsKey(formId) Then
                 Return gv.Item(formId)
             Else
-                Dim fieldsDictionary As GartaNiaDictionary(Of String, [Field]) = [Field].LoadByFormIdToDictionary(provider, formId)
+                Dim fieldsDictionary As GartaNiaDictionary(Of String, Fundamentals.Model.MetaForms.Field) = Fundamentals.Model.MetaForms.Field.LoadByFormIdToDictionary(provider, formId)
                 gv.Add(formId, fieldsDictionary)
 
                 ' The fields are copied into the form's MetaFormCache entry only if that form
@@ -40,7 +40,7 @@ Public Class CustomFieldsCache
                 If MetaFormCache.MetaFormWithoutLoad(formId) IsNot Nothing Then
                     If MetaFormCache.MetaFormWithoutLoad(formId).CustomFieldsDictionaryWithoutLoad Is Nothing Then
                         If fieldsDictionary IsNot Nothing AndAlso fieldsDictionary.Count = 0 Then
-                            MetaFormCache.MetaFormWithoutLoad(formId).CustomFields = New GartaNiaObjectList(Of [Field])
+                            MetaFormCache.MetaFormWithoutLoad(formId).CustomFields = New GartaNiaObjectList(Of Fundamentals.Model.MetaForms.Field)
                         Else
                             MetaFormCache.MetaFormWithoutLoad(formId).CustomFieldsDictionaryWithoutLoad = fieldsDictionary
                         End If
@@ -55,7 +55,7 @@ Public Class CustomFieldsCache
     ''' <summary>
     ''' The getter never loads; a miss returns Nothing.
     ''' </summary>
-    Public Shared Property CustomFieldsWithoutLoad(formId As Integer) As GartaNiaDictionary(Of String, [Field])
+    Public Shared Property CustomFieldsWithoutLoad(formId As Integer) As GartaNiaDictionary(Of String, Fundamentals.Model.MetaForms.Field)
         Get
             If gv.ContainsKey(formId) Then
                 Return gv.Item(formId)
@@ -63,12 +63,12 @@ Public Class CustomFieldsCache
                 Return Nothing
             End If
         End Get
-        Set(value As GartaNiaDictionary(Of String, [Field]))
+        Set(value As GartaNiaDictionary(Of String, Fundamentals.Model.MetaForms.Field))
             ' Nothing or empty values are ignored, and an existing entry is never replaced, so
             ' the first non-empty value set for a form wins.
             If value IsNot Nothing AndAlso value.Count > 0 Then
                 If _CustomFieldsCache Is Nothing Then
-                    _CustomFieldsCache = New Dictionary(Of Integer, GartaNiaDictionary(Of String, [Field]))
+                    _CustomFieldsCache = New Dictionary(Of Integer, GartaNiaDictionary(Of String, Fundamentals.Model.MetaForms.Field))
                 End If
 
                 If Not _CustomFieldsCache.ContainsKey(formId) Then

@@ -105,8 +105,8 @@ Public NotInheritable Class DirectoryCleaner
                     ' The exclusive open fails while another process holds the file, so lock files
                     ' of documents still open are kept.
                     If CanOpenExclusively(f) Then
-                        File.SetAttributes(f, FileAttributes.Normal)
-                        File.Delete(f)
+                        IO.File.SetAttributes(f, FileAttributes.Normal)
+                        IO.File.Delete(f)
                         cleaned += 1
                     End If
                 End If
@@ -138,11 +138,11 @@ Public NotInheritable Class DirectoryCleaner
     Private Shared Sub NormalizeAttributes(rootStr As String)
         For Each filePath In SafeEnumerateFilesRecursive(rootStr)
             Try
-                File.SetAttributes(filePath, FileAttributes.Normal)
+                IO.File.SetAttributes(filePath, FileAttributes.Normal)
             Catch
             End Try
         Next
-        For Each dir In SafeEnumerateDirectoriesRecursive(rootStr)
+        For Each dir As String In SafeEnumerateDirectoriesRecursive(rootStr)
             Try
                 Dim dirInfo As New DirectoryInfo(dir)
                 ' Assigning only Directory also clears read-only, hidden and system flags.
@@ -165,7 +165,7 @@ Public NotInheritable Class DirectoryCleaner
             Using fs As New FileStream(probe, FileMode.CreateNew, FileAccess.Write, FileShare.None)
                 fs.Write(New Byte(0) {}, 0, 1)
             End Using
-            File.Delete(probe)
+            IO.File.Delete(probe)
             Return True
         Catch
             Return False

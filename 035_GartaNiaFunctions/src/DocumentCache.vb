@@ -10,20 +10,20 @@ Public Class DocumentCache
 
 #Region "Private members"
 
-  Private Shared _Cache As GartaNiaDictionary(Of Integer, Document)
+  Private Shared _Cache As GartaNiaDictionary(Of Integer, Fundamentals.Model.Document)
 
 #End Region
 
 
 #Region "Properties"
 
-  Public Shared Property Cache As GartaNiaDictionary(Of Integer, Document)
+  Public Shared Property Cache As GartaNiaDictionary(Of Integer, Fundamentals.Model.Document)
     Get
       ' Created lazily, so ClearCache only needs to set the field to Nothing.
-      If _Cache Is Nothing Then _Cache = New GartaNiaDictionary(Of Integer, Document)()
+      If _Cache Is Nothing Then _Cache = New GartaNiaDictionary(Of Integer, Fundamentals.Model.Document)()
       Return _Cache
     End Get
-    Set(ByVal value As GartaNiaDictionary(Of Integer, Document))
+    Set(ByVal value As GartaNiaDictionary(Of Integer, Fundamentals.Model.Document))
       _Cache = value
     End Set
   End Property
@@ -37,16 +37,16 @@ Public Class DocumentCache
     _Cache = Nothing
   End Sub
 
-  Public Shared Function LoadDocumentById(ByVal provider As Provider, ByVal documentId As Integer) As Document
+  Public Shared Function LoadDocumentById(ByVal provider As Provider, ByVal documentId As Integer) As Fundamentals.Model.Document
 
-    Dim loadedDocument As Document
+    Dim loadedDocument As Fundamentals.Model.Document
 
     If Cache.ContainsKey(documentId) Then
       loadedDocument = Cache(documentId)
     Else
       ' Documents are loaded with every Boolean option False, and that is the form that gets
       ' cached.
-      loadedDocument = Document.LoadById(provider, documentId, False, False, False, False, False, False, False)
+      loadedDocument = Fundamentals.Model.Document.LoadById(provider, documentId, False, False, False, False, False, False, False)
       If loadedDocument IsNot Nothing Then
         ' Stored under loadedDocument.Id but looked up by documentId, so the two must match for
         ' later hits.

@@ -11,12 +11,12 @@ Imports Gartania.StringHelperFunctions.String
 ''' </summary>
 Public Class ExifFieldsHelper
     Private Property Provider As Provider
-    Protected ReadOnly Property CustomFields As GartaNiaDictionary(Of Integer, Field)
+    Protected ReadOnly Property CustomFields As GartaNiaDictionary(Of Integer, Fundamentals.Model.MetaForms.Field)
         Get
             ' Loaded once and cached until ClearCachedData. A dictionary passed to the constructor
             ' is used as given: labels are not resolved and empty list fields are not removed.
             If _CustomFields Is Nothing Then
-                _CustomFields = Field.LoadAllToDictionaryWithIntegerKey(Provider)
+                _CustomFields = Fundamentals.Model.MetaForms.Field.LoadAllToDictionaryWithIntegerKey(Provider)
                 If _CustomFields IsNot Nothing AndAlso _CustomFields.Values IsNot Nothing AndAlso _CustomFields.Values.Count > 0 Then
                     Dim removeFieldIdList As New List(Of Integer)
                     For Each customField In _CustomFields.Values
@@ -41,7 +41,7 @@ Public Class ExifFieldsHelper
         End Get
 
     End Property
-    Private _CustomFields As GartaNiaDictionary(Of Integer, Field)
+    Private _CustomFields As GartaNiaDictionary(Of Integer, Fundamentals.Model.MetaForms.Field)
 
     Public ReadOnly Property StoredImageRules As GartaNiaObjectList(Of ImageRule)
         Get
@@ -59,12 +59,12 @@ Public Class ExifFieldsHelper
     Public Sub New(provider As Provider)
         Me.Provider = provider
     End Sub
-    Public Sub New(provider As Provider, customFields As GartaNiaDictionary(Of Integer, Field))
+    Public Sub New(provider As Provider, customFields As GartaNiaDictionary(Of Integer, Fundamentals.Model.MetaForms.Field))
         Me.New(provider)
         _CustomFields = customFields
     End Sub
 
-    Public Function GetCustomField(fieldId As Integer) As Field
+    Public Function GetCustomField(fieldId As Integer) As Fundamentals.Model.MetaForms.Field
         If CustomFields.ContainsKey(fieldId) Then Return CustomFields(fieldId)
         Return Nothing
     End Function
@@ -79,7 +79,7 @@ Public Class ExifFieldsHelper
     Public Sub GetCustomDataAndDateTaken(fullPath As String, ByRef customData As String, ByRef dateTaken As Date?)
         customData = String.Empty
         dateTaken = Nothing
-        If Not File.FileExists(fullPath) OrElse Not Document.ExifTagsSupported(System.IO.Path.GetExtension(fullPath)) Then Return
+        If Not File.FileExists(fullPath) OrElse Not Fundamentals.Model.Document.ExifTagsSupported(System.IO.Path.GetExtension(fullPath)) Then Return
         Try
             Dim exif = New ExifTagCollection(fullPath)
             GetCustomData(exif, customData, dateTaken)
@@ -138,7 +138,7 @@ Public Class ExifFieldsHelper
         dateTaken = Nothing
         ' An explicit extension overrides the one in the path when checking tag support.
         extension = If(String.IsNullOrEmpty(extension), System.IO.Path.GetExtension(fullPath), extension)
-        If Not File.FileExists(fullPath) OrElse Not Document.ExifTagsSupported(extension) Then Return
+        If Not File.FileExists(fullPath) OrElse Not Fundamentals.Model.Document.ExifTagsSupported(extension) Then Return
         Try
             Dim exif = New ExifTagCollection(fullPath)
             For Each tag As ExifTag In exif

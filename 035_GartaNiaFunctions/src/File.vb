@@ -263,7 +263,7 @@ Public Class File
 
     Public Shared Function GetFileContentAsBase64String(ByVal filename As String) As String
         Try
-            Return Convert.ToBase64String(StreamFile(filename))
+            Return System.Convert.ToBase64String(StreamFile(filename))
         Catch ex As Exception
         End Try
         Return Nothing
@@ -1062,7 +1062,7 @@ Public Class File
         If (currentUser IsNot Nothing) AndAlso (currentUser.UserId <> -1) Then
             Try
                 Dim SID As String = WindowsIdentity.GetCurrent.User.Value
-                Dim profilePath As Object = Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Windows NT\CurrentVersion\ProfileList\" & SID)?.GetValue("ProfileImagePath")
+                Dim profilePath As Object = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Windows NT\CurrentVersion\ProfileList\" & SID)?.GetValue("ProfileImagePath")
                 If profilePath IsNot Nothing Then
                     Dim appSettingsPath As String = Path.Combine(CType(profilePath, String), "Application Data\Microsoft")
                     Dim k1 As RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Microsoft\Office")

@@ -9,19 +9,19 @@ Public Class FileCache
 
 #Region "Private members"
 
-  Private Shared _FileCache As GartaNiaDictionary(Of Integer, File)
+  Private Shared _FileCache As GartaNiaDictionary(Of Integer, Fundamentals.Model.File)
 
 #End Region
 
 
 #Region "Properties"
 
-  Public Shared Property FileCache As GartaNiaDictionary(Of Integer, File)
+  Public Shared Property FileCache As GartaNiaDictionary(Of Integer, Fundamentals.Model.File)
     Get
-      If _FileCache Is Nothing Then _FileCache = New GartaNiaDictionary(Of Integer, File)()
+      If _FileCache Is Nothing Then _FileCache = New GartaNiaDictionary(Of Integer, Fundamentals.Model.File)()
       Return _FileCache
     End Get
-    Set(ByVal value As GartaNiaDictionary(Of Integer, File))
+    Set(ByVal value As GartaNiaDictionary(Of Integer, Fundamentals.Model.File))
       _FileCache = value
     End Set
   End Property
@@ -35,15 +35,15 @@ Public Class FileCache
     _FileCache = Nothing
   End Sub
 
-  Public Shared Function LoadFileById(ByVal provider As Provider, ByVal fileId As Integer) As File
+  Public Shared Function LoadFileById(ByVal provider As Provider, ByVal fileId As Integer) As Fundamentals.Model.File
 
-    Dim loadedFile As File
+    Dim loadedFile As Fundamentals.Model.File
 
     If FileCache.ContainsKey(fileId) Then
       loadedFile = FileCache(fileId)
     Else
       ' Files are cached in the form loaded with these fixed options.
-      loadedFile = File.LoadById(provider, fileId, False, False, True, True, False, False)
+      loadedFile = Fundamentals.Model.File.LoadById(provider, fileId, False, False, True, True, False, False)
       ' A Nothing result is not cached, so a missing file is queried again on every call.
       If loadedFile IsNot Nothing Then FileCache.Add(loadedFile.Id, loadedFile)
     End If

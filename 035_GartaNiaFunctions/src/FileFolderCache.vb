@@ -10,19 +10,19 @@ Public Class FileFolderCache
 
 #Region "Private members"
 
-  Private Shared _FileFolderCache As GartaNiaDictionary(Of Integer, FileFolder)
+  Private Shared _FileFolderCache As GartaNiaDictionary(Of Integer, Fundamentals.Model.FileFolder)
 
 #End Region
 
 
 #Region "Properties"
 
-  Public Shared Property FileFolderCache As GartaNiaDictionary(Of Integer, FileFolder)
+  Public Shared Property FileFolderCache As GartaNiaDictionary(Of Integer, Fundamentals.Model.FileFolder)
     Get
-      If _FileFolderCache Is Nothing Then _FileFolderCache = New GartaNiaDictionary(Of Integer, FileFolder)()
+      If _FileFolderCache Is Nothing Then _FileFolderCache = New GartaNiaDictionary(Of Integer, Fundamentals.Model.FileFolder)()
       Return _FileFolderCache
     End Get
-    Set(ByVal value As GartaNiaDictionary(Of Integer, FileFolder))
+    Set(ByVal value As GartaNiaDictionary(Of Integer, Fundamentals.Model.FileFolder))
       _FileFolderCache = value
     End Set
   End Property
@@ -36,15 +36,15 @@ Public Class FileFolderCache
     _FileFolderCache = Nothing
   End Sub
 
-  Public Shared Function LoadFileFolderById(ByVal provider As Provider, ByVal fileFolderId As Integer) As FileFolder
+  Public Shared Function LoadFileFolderById(ByVal provider As Provider, ByVal fileFolderId As Integer) As Fundamentals.Model.FileFolder
 
-    Dim loadedFolder As FileFolder
+    Dim loadedFolder As Fundamentals.Model.FileFolder
 
     If FileFolderCache.ContainsKey(fileFolderId) Then
       loadedFolder = FileFolderCache(fileFolderId)
     Else
       ' Folders are cached in the form loaded with the False option.
-      loadedFolder = FileFolder.LoadById(provider, fileFolderId, False)
+      loadedFolder = Fundamentals.Model.FileFolder.LoadById(provider, fileFolderId, False)
       ' A Nothing result is not cached, so a missing folder is queried again each time.
       If loadedFolder IsNot Nothing Then FileFolderCache.Add(loadedFolder.Id, loadedFolder)
     End If

@@ -18,7 +18,7 @@ Public Class GartaNiaConfiguration
 	End Sub
 
 	Private Function GetConfigSettings(configFileName As String) As Dictionary(Of String, Boolean)
-		If String.IsNullOrEmpty(configFileName) OrElse File.Exists(configFileName) = False Then Return Nothing
+		If String.IsNullOrEmpty(configFileName) OrElse IO.File.Exists(configFileName) = False Then Return Nothing
 
 		Dim configFileMap As New ExeConfigurationFileMap() With {.ExeConfigFilename = configFileName}
 		' ConfigurationUserLevel.None reads only the mapped file, without merging any

@@ -9,16 +9,16 @@ Imports GartaNia.Fundamentals.Model.Log
 ''' </summary>
 Public Class LangDevNameIndex
 	Private Shared CacheLastCleared As DateTime
-	Private Shared _IndexTable As GartaNiaDictionary(Of String, Collection(Of Language))
+	Private Shared _IndexTable As GartaNiaDictionary(Of String, ObjectModel.Collection(Of Localization.Language))
 
-	Public Shared Property IndexTable() As GartaNiaDictionary(Of String, Collection(Of Language))
+	Public Shared Property IndexTable() As GartaNiaDictionary(Of String, ObjectModel.Collection(Of Localization.Language))
 		Get
 			If _IndexTable Is Nothing Then
-				_IndexTable = New GartaNiaDictionary(Of String, Collection(Of Language))
+				_IndexTable = New GartaNiaDictionary(Of String, ObjectModel.Collection(Of Localization.Language))
 			End If
 			Return _IndexTable
 		End Get
-		Set(value As GartaNiaDictionary(Of String, Collection(Of Language)))
+		Set(value As GartaNiaDictionary(Of String, ObjectModel.Collection(Of Localization.Language)))
 			_IndexTable = value
 			' Assigning Nothing also forgets which keys were fully loaded, so the getter's
 			' fresh empty table is never treated as complete.

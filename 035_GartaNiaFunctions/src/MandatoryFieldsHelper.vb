@@ -50,8 +50,8 @@ Public Class MandatoryFieldsHelper
     ''' CheckMandatoryFields then returns True and CheckDateTimeFields adds nothing.
     ''' </summary>
     Private ReadOnly Property MandatoryFieldsListNewDesigner As New Collection(Of XamlControl)
-    Private _customFields As GartaNiaDictionary(Of String, Field)
-    Private Property Document As Document
+    Private _customFields As GartaNiaDictionary(Of String, Fundamentals.Model.MetaForms.Field)
+    Private Property Document As Fundamentals.Model.Document
     Public Property CurrentDocumentTypeId As Integer = 0
 
     ''' <summary>
@@ -64,12 +64,12 @@ Public Class MandatoryFieldsHelper
         CustomFieldsCache.ClearCache()
     End Sub
 
-    Public Sub New(provider As Provider, document As Document, mailList_CanEditFieldContent As Boolean)
+    Public Sub New(provider As Provider, document As Fundamentals.Model.Document, mailList_CanEditFieldContent As Boolean)
         Me.New(provider)
         UpdatePropertiesByDocument(document, mailList_CanEditFieldContent)
     End Sub
 
-    Public Sub UpdatePropertiesByDocument(document As Document, mailList_CanEditFieldContent As Boolean)
+    Public Sub UpdatePropertiesByDocument(document As Fundamentals.Model.Document, mailList_CanEditFieldContent As Boolean)
         CustomData = document.CustomData
         Parts = document.Parts
         DocumentMailList = document.DocumentMailList
@@ -78,7 +78,7 @@ Public Class MandatoryFieldsHelper
     End Sub
 
     '<--- 066: Validating Document when autosubmit is enabled in Outlook Document Submission
-    Public Function ValidateDocument(document As Document, mailList_CanEditFieldContent As Boolean) As Boolean
+    Public Function ValidateDocument(document As Fundamentals.Model.Document, mailList_CanEditFieldContent As Boolean) As Boolean
         UpdatePropertiesByDocument(document, mailList_CanEditFieldContent)
 
         Dim response As Boolean = True
@@ -102,7 +102,7 @@ Public Class MandatoryFieldsHelper
         ' A missing type id means nothing is mandatory and the list stays empty.
         If documentTypeId <= 0 Then Return False
 
-        Dim currentDocType = DocumentType.LoadById(Provider, documentTypeId)
+        Dim currentDocType = Fundamentals.Model.DocumentType.LoadById(Provider, documentTypeId)
         Dim currentForm = MetaFormCache.MetaForm(Me.Provider, currentDocType.DesignId)
 
         ' _customFields is replaced only when a form is found; otherwise it keeps the previous
@@ -118,8 +118,8 @@ Public Class MandatoryFieldsHelper
         If currentForm IsNot Nothing Then
             If currentForm.IsNewDesign Then
                 Dim designTabControl = TabControl.FromXmlString(Me.Provider, currentForm.Xaml)
-                For Each tab In designTabControl.Items
-                    For Each XamlControl In tab.Controls
+                For Each tab As TabItem In designTabControl.Items
+                    For Each XamlControl As XamlControl In tab.Controls
                         If Not XamlControl.ReadOnly Then
                             ' A control flagged mandatory can be added a second time by the checks
                             ' below. CheckMandatoryFields then evaluates it twice with the same
@@ -216,7 +216,7 @@ Public Class MandatoryFieldsHelper
         End If
     End Function
 
-    Public Function CheckMandatoryFields(document As Document) As Boolean
+    Public Function CheckMandatoryFields(document As Fundamentals.Model.Document) As Boolean
         ' Empty custom data is replaced by an empty skeleton, so LoadXml succeeds and every field
         ' counts as absent.
         If CustomData Is Nothing OrElse CustomData.Length = 0 Then
@@ -391,7 +391,7 @@ Public Class MandatoryFieldsHelper
     ''' Writes today's default date into custom data for each mandatory date picker that has a
     ''' default type but no element yet. Existing elements are never overwritten.
     ''' </summary>
-    Public Sub CheckDateTimeFields(document As Document)
+    Public Sub CheckDateTimeFields(document As Fundamentals.Model.Document)
 
         Dim customDataXml = document.CustomData
         If customDataXml Is Nothing OrElse customDataXml.Length = 0 Then

@@ -130,7 +130,7 @@ Public Class NodeHelper
                 result = result AndAlso Not folder.ParentFileIsLocked
                 ' A Mail folder accepts the document only when its extension is an email
                 ' extension, e.g. a non-email file in a Mail folder gives False.
-                result = result AndAlso (folder.FolderType = Fundamentals.Model.FileFolder.FolderTypes.Normal OrElse (folder.FolderType = Fundamentals.Model.FileFolder.FolderTypes.Mail AndAlso source.Extension.IsExtensionEmail))
+                result = result AndAlso (folder.FolderType = Fundamentals.Model.FileFolder.FolderTypes.Normal OrElse (folder.FolderType = Fundamentals.Model.FileFolder.FolderTypes.Mail AndAlso Gartania.StringHelperFunctions.ExtensionHelper.IsExtensionEmail(source.Extension)))
             Case Else
                 Return False
         End Select

@@ -111,14 +111,14 @@ Public Class P
 
 #End Region
 
-    Public Shared Function HasAdministrativePermission(functionId As [Function], provider As Provider, disablePermissionCache As Boolean) As Boolean
+    Public Shared Function HasAdministrativePermission(functionId As Fundamentals.Enums.[Function], provider As Provider, disablePermissionCache As Boolean) As Boolean
 
         ' Administrative rights are read from the organization root with record id 1.
         Return GetRootObjectPermission(TableId.OrganizationRoot, 1, provider, disablePermissionCache).HasPermission(functionId)
 
     End Function
 
-    Public Shared Function HasPermission(obj As IObjectWithPermissions, functionId As [Function], provider As Provider, disablePermissionCache As Boolean) As Boolean
+    Public Shared Function HasPermission(obj As IObjectWithPermissions, functionId As Fundamentals.Enums.[Function], provider As Provider, disablePermissionCache As Boolean) As Boolean
 
         If obj Is Nothing Then
             Return False
@@ -134,7 +134,7 @@ Public Class P
     ''' <summary>
     ''' An empty functions list returns True, because All is vacuously true.
     ''' </summary>
-    Public Shared Function HasAllPermissions(obj As IObjectWithPermissions, functions As IEnumerable(Of [Function]), provider As Provider, disablePermissionCache As Boolean) As Boolean
+    Public Shared Function HasAllPermissions(obj As IObjectWithPermissions, functions As IEnumerable(Of Fundamentals.Enums.[Function]), provider As Provider, disablePermissionCache As Boolean) As Boolean
 
         If obj Is Nothing Then
             Return False
@@ -147,7 +147,7 @@ Public Class P
     ''' <summary>
     ''' An empty functions list returns False.
     ''' </summary>
-    Public Shared Function HasAtLeastOnePermission(obj As IObjectWithPermissions, functions As IEnumerable(Of [Function]), provider As Provider, disablePermissionCache As Boolean) As Boolean
+    Public Shared Function HasAtLeastOnePermission(obj As IObjectWithPermissions, functions As IEnumerable(Of Fundamentals.Enums.[Function]), provider As Provider, disablePermissionCache As Boolean) As Boolean
 
         If obj Is Nothing Then
             Return False
@@ -161,19 +161,19 @@ Public Class P
     ''' CType throws InvalidCastException if obj does not implement IObjectWithPermissions. Nothing
     ''' passes through and yields False.
     ''' </summary>
-    Public Shared Function HasPermission(obj As Object, functionId As [Function], provider As Provider, disablePermissionCache As Boolean) As Boolean
+    Public Shared Function HasPermission(obj As Object, functionId As Fundamentals.Enums.[Function], provider As Provider, disablePermissionCache As Boolean) As Boolean
 
         Return HasPermission(CType(obj, IObjectWithPermissions), functionId, provider, disablePermissionCache)
 
     End Function
 
-    Public Shared Function HasAllPermissions(obj As Object, functions As IEnumerable(Of [Function]), provider As Provider, disablePermissionCache As Boolean) As Boolean
+    Public Shared Function HasAllPermissions(obj As Object, functions As IEnumerable(Of Fundamentals.Enums.[Function]), provider As Provider, disablePermissionCache As Boolean) As Boolean
 
         Return HasAllPermissions(CType(obj, IObjectWithPermissions), functions, provider, disablePermissionCache)
 
     End Function
 
-    Public Shared Function HasAtLeastOnePermission(obj As Object, functions As IEnumerable(Of [Function]), provider As Provider, disablePermissionCache As Boolean) As Boolean
+    Public Shared Function HasAtLeastOnePermission(obj As Object, functions As IEnumerable(Of Fundamentals.Enums.[Function]), provider As Provider, disablePermissionCache As Boolean) As Boolean
 
         Return HasAtLeastOnePermission(CType(obj, IObjectWithPermissions), functions, provider, disablePermissionCache)
 
@@ -182,7 +182,7 @@ Public Class P
     ''' <summary>
     ''' Uses the record's own permission instead of its permission root.
     ''' </summary>
-    Public Shared Function HasPermission(tableId As TableId, recordId As Integer, functionId As [Function], provider As Provider, disablePermissionCache As Boolean) As Boolean
+    Public Shared Function HasPermission(tableId As TableId, recordId As Integer, functionId As Fundamentals.Enums.[Function], provider As Provider, disablePermissionCache As Boolean) As Boolean
 
         Return GetObjectPermission(tableId, recordId, provider, disablePermissionCache).HasPermission(functionId)
 
@@ -192,12 +192,12 @@ Public Class P
     ''' Applies only to the three shortcut functions and only to document types that report
     ''' HasShortcut.
     ''' </summary>
-    Public Shared Function ObjectIsDocumentAndHasImplicitShortcutPermission(obj As Object, functionId As [Function], provider As Provider) As Boolean
+    Public Shared Function ObjectIsDocumentAndHasImplicitShortcutPermission(obj As Object, functionId As Fundamentals.Enums.[Function], provider As Provider) As Boolean
 
         Select Case functionId
-            Case [Function].ShortcutRead,
-                 [Function].ShortcutChange,
-                 [Function].ShortcutDelete
+            Case Fundamentals.Enums.[Function].ShortcutRead,
+                 Fundamentals.Enums.[Function].ShortcutChange,
+                 Fundamentals.Enums.[Function].ShortcutDelete
 
                 ' If obj is none of the three document types, id stays 0 and the result is False.
                 Dim id As Integer
@@ -312,6 +312,16 @@ Public Class P
             Loop
         End SyncLock
 
+    End Sub
+
+    ''' <summary>
+    ''' Drops every cached permission answer, so the next checks ask the provider again.
+    ''' </summary>
+    Public Shared Sub Clear()
+        SyncLock SyncObject
+            PermissionDictionary.Clear()
+            PermissionTimes.Clear()
+        End SyncLock
     End Sub
 
 End Class

@@ -15,13 +15,13 @@ Public Class PermissionHelper
 
                 ' The type test guards against a NodeType that does not match the runtime class;
                 ' such nodes count as not public.
-                isPublicAccess = TypeOf nodeItem Is Document AndAlso CType(nodeItem, Document).PACReferenceId <> 0
+                isPublicAccess = TypeOf nodeItem Is Fundamentals.Model.Nodes.Document AndAlso CType(nodeItem, Fundamentals.Model.Nodes.Document).PACReferenceId <> 0
             Case NodeType.File,
                  NodeType.FileShortcut
 
-                isPublicAccess = TypeOf nodeItem Is File AndAlso CType(nodeItem, File).PACReferenceId <> 0
+                isPublicAccess = TypeOf nodeItem Is Fundamentals.Model.Nodes.File AndAlso CType(nodeItem, Fundamentals.Model.Nodes.File).PACReferenceId <> 0
             Case NodeType.FileFolder
-                isPublicAccess = TypeOf nodeItem Is FileFolder AndAlso CType(nodeItem, FileFolder).PACReferenceId <> 0
+                isPublicAccess = TypeOf nodeItem Is Fundamentals.Model.Nodes.FileFolder AndAlso CType(nodeItem, Fundamentals.Model.Nodes.FileFolder).PACReferenceId <> 0
         End Select
         ' Node types not listed stay False.
         Return isPublicAccess

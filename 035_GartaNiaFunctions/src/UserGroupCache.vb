@@ -49,7 +49,7 @@ Public Class UserGroupCache
 		If GroupCache.ContainsKey(groupId) Then
 			Return GroupCache(groupId)
 		Else
-			Dim group = Group.LoadById(provider, groupId)
+			Dim group = Fundamentals.Model.Users.Group.LoadById(provider, groupId)
 			If Not group Is Nothing Then
 				If Not GroupCache.ContainsKey(groupId) Then
 					GroupCache.Add(group.GroupId, group)

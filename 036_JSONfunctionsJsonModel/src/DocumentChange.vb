@@ -108,7 +108,7 @@ Public Class DocumentChange
 
    '  only generates the 'after' object
    '  the 'before object' must be provided by the program
-   Public Shared Function CreateJsonModelObject(provider As Provider, document As Document, documentBefore As Document,
+   Public Shared Function CreateJsonModelObject(provider As Provider, document As GartaNia.Fundamentals.Model.Document, documentBefore As GartaNia.Fundamentals.Model.Document,
                                                 Optional starterId As Integer = 0) As DocumentChange
       ' Returns Nothing rather than a half-filled snapshot when either version is missing, so
       ' callers must check for Nothing.

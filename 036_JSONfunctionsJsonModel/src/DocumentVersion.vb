@@ -30,12 +30,12 @@ Public Class DocumentVersion
             Return Nothing
         End If
 
-        ' Any MinorVersion above zero gives Minor: 2.0 is Major, 2.1 is Minor. Extension keeps
+        ' Any MinorVersion above zero gives Draft: 2.0 is Published, 2.1 is Draft. Extension keeps
         ' the leading dot, such as ".docx", and is empty when the path has none.
         Return New DocumentVersion With {
             .DocumentId = sourceVersion.DocumentId,
             .VersionId = sourceVersion.Id,
-            .VersionType = If(sourceVersion.MinorVersion > 0, VersionTypeEnum.Minor, VersionTypeEnum.Major),
+            .VersionType = If(sourceVersion.MinorVersion > 0, VersionTypeEnum.Draft, VersionTypeEnum.Published),
             .Comment = sourceVersion.Description,
             .Extension = IO.Path.GetExtension(sourceVersion.Path),
             .MajorVersion = sourceVersion.MajorVersion,

@@ -75,7 +75,7 @@ Public Class FileChange
     ''' Returns Nothing when either file is Nothing, so callers must check the result before
     ''' serializing or approving it. A starterId of 0 or less falls back to the provider's user.
     ''' </summary>
-    Public Shared Function CreateJsonModelObject(provider As Provider, file As File, fileBefore As File, Optional starterId As Integer = 0) As FileChange
+    Public Shared Function CreateJsonModelObject(provider As Provider, file As GartaNia.Fundamentals.Model.File, fileBefore As GartaNia.Fundamentals.Model.File, Optional starterId As Integer = 0) As FileChange
         If file Is Nothing OrElse fileBefore Is Nothing Then Return Nothing
         ' CaseId and NodeId both take file.Id. IIf is an ordinary function, so provider.UserId
         ' is read even when starterId is used.

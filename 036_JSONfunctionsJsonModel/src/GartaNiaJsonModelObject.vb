@@ -59,7 +59,7 @@ Public MustInherit Class GartaNiaJsonModelObject
         ' omitRootObject is True, so the customdata root is dropped and its children become
         ' the top-level keys. XML values arrive as strings, which is why the date step parses
         ' them with Double.TryParse.
-        Dim jsonObj = JsonConvert.DeserializeObject(Of JObject)(JsonConvert.SerializeXmlNode(doc, Formatting.Indented, True))
+        Dim jsonObj = JsonConvert.DeserializeObject(Of JObject)(JsonConvert.SerializeXmlNode(doc, Newtonsoft.Json.Formatting.Indented, True))
         Dim dictionary As Dictionary(Of String, Object) = Nothing
 
         Try

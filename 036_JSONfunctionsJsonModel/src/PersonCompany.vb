@@ -19,7 +19,7 @@ Public Class PersonCompany
 	''' Key supplies the company fields through Contact, and Value supplies ContactRelationId. A
 	''' missing Key or Value throws.
 	''' </summary>
-	Public Shared Function CreateJsonModelObject(ByVal contactRelation As KeyValuePair(Of Company, ContactPosition)) As PersonCompany
+	Public Shared Function CreateJsonModelObject(ByVal contactRelation As KeyValuePair(Of GartaNia.Fundamentals.Model.AddressBook.Company, ContactPosition)) As PersonCompany
 		Dim jsonObject = New PersonCompany With {.CompanyId = CType(contactRelation.Key, Contact).ContactId,
 			.DisplayName = CType(contactRelation.Key, Contact).DisplayName,
 			.Primary = CType(contactRelation.Key, Contact).IsPrimary, .ContactRelationId = contactRelation.Value.ContactPositionId}

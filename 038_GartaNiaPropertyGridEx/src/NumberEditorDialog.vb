@@ -45,9 +45,9 @@ Public Class NumberEditorDialog
 
             If Me.IsCurrency Then
                 Select Case Me.WhereShowCurrencyCode
-                    Case Fundamentals.Model.Designer.Double.TypeShowCurrencyCode.BeforeValue
+                    Case Fundamentals.Model.Designer.Double.TypeShowCurrencyCode.Prefix
                         Me.CurrencyPrefixRadioButton.Checked = True
-                    Case Fundamentals.Model.Designer.Double.TypeShowCurrencyCode.AfterValue
+                    Case Fundamentals.Model.Designer.Double.TypeShowCurrencyCode.Suffix
                         Me.CurrencySuffixRadioButton.Checked = True
                 End Select
             End If
@@ -75,9 +75,9 @@ Public Class NumberEditorDialog
         Else
             If Me.IsCurrency Then
                 Select Case Me.WhereShowCurrencyCode
-                    Case Fundamentals.Model.Designer.Double.TypeShowCurrencyCode.BeforeValue
+                    Case Fundamentals.Model.Designer.Double.TypeShowCurrencyCode.Prefix
                         Me.CurrencyPrefixRadioButton.Checked = True
-                    Case Fundamentals.Model.Designer.Double.TypeShowCurrencyCode.AfterValue
+                    Case Fundamentals.Model.Designer.Double.TypeShowCurrencyCode.Suffix
                         Me.CurrencySuffixRadioButton.Checked = True
                 End Select
             End If
@@ -118,9 +118,9 @@ Public Class NumberEditorDialog
         ' When neither button is checked, the position passed to the constructor is kept.
         If Me.IsCurrency Then
             If Me.CurrencyPrefixRadioButton.Checked Then
-                _WhereShowCurrencyCode = Fundamentals.Model.Designer.Double.TypeShowCurrencyCode.BeforeValue
+                _WhereShowCurrencyCode = Fundamentals.Model.Designer.Double.TypeShowCurrencyCode.Prefix
             ElseIf Me.CurrencySuffixRadioButton.Checked Then
-                _WhereShowCurrencyCode = Fundamentals.Model.Designer.Double.TypeShowCurrencyCode.AfterValue
+                _WhereShowCurrencyCode = Fundamentals.Model.Designer.Double.TypeShowCurrencyCode.Suffix
             End If
         End If
         Me.DialogResult = System.Windows.Forms.DialogResult.OK
@@ -170,7 +170,7 @@ Public Class NumberEditorDialog
 
     Public Property IsCurrency As Boolean = False
 
-    Public Property WhereShowCurrencyCode As Fundamentals.Model.Designer.Double.TypeShowCurrencyCode = Fundamentals.Model.Designer.Double.TypeShowCurrencyCode.BeforeValue
+    Public Property WhereShowCurrencyCode As Fundamentals.Model.Designer.Double.TypeShowCurrencyCode = Fundamentals.Model.Designer.Double.TypeShowCurrencyCode.Prefix
 
     Private _CurrencyCodeExample As String
 

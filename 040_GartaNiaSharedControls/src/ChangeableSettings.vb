@@ -42,7 +42,7 @@ Public Class ChangeableSettings
 #End Region
 
     Public Sub Initialize(pollingInterval As Integer)
-        _TrackingDBConnectionString = GartaNia.Fundamentals.Model.LicenseManager.Installation.DecryptData(Workflow.ActivitiesV1.WebService.Shared.GetPersistanceDBConnectionString, "")
+        _TrackingDBConnectionString = GartaNia.Fundamentals.Model.LicenseManager.Installation.DecryptData(GartaNia.Workflow.ActivitiesV1.WebService.Shared.GetPersistanceDBConnectionString, "")
         _PollingInterval = pollingInterval
     End Sub
 End Class

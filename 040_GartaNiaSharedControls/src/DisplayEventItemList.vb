@@ -112,12 +112,12 @@ Public Class DisplayEventItemList
 End Class
 
 Public Class DisplayEventItemBindingList
-    Inherits BindingListBase(Of DisplayEventItem)
+    Inherits Fundamentals.Objects.BindingListBase(Of DisplayEventItem)
 
     ''' <summary>
     ''' Sorts by EventDateTime, while ReloadTrackingInformation sorts by Id.
     ''' </summary>
-    Public Sub Sort()
+    Public Overloads Sub Sort()
         MyBase.Sort("EventDateTime", System.ComponentModel.ListSortDirection.Descending)
 
     End Sub

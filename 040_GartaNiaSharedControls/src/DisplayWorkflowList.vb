@@ -9,7 +9,7 @@ Public Class DisplayWorkflowList
     Private Shared _Instance As DisplayWorkflowList
     Private _DisplayedWorkflows As List(Of SqlTrackingWorkflowInstance) = Nothing
     Private _DisplayWorkflowItemBindingList As DisplayWorkflowItemBindingList
-    Private _WorkflowList As GartaNiaObjectList(Of Workflow)
+    Private _WorkflowList As GartaNiaObjectList(Of Fundamentals.Model.Workflow.Workflow)
 
     ''' <summary>
     ''' Returns the one shared list per process, created on first call and kept for the life of the
@@ -27,10 +27,10 @@ Public Class DisplayWorkflowList
     ''' Loads all workflow definitions once and caches them. Setting _WorkflowList to Nothing makes
     ''' the next read load them again.
     ''' </summary>
-    Private ReadOnly Property LoadedWorkflows() As GartaNiaObjectList(Of Workflow)
+    Private ReadOnly Property LoadedWorkflows() As GartaNiaObjectList(Of Fundamentals.Model.Workflow.Workflow)
         Get
             If _WorkflowList Is Nothing Then
-                _WorkflowList = Workflow.LoadAll(My.Application.Provider, False)
+                _WorkflowList = Fundamentals.Model.Workflow.Workflow.LoadAll(My.Application.Provider, False)
             End If
             Return _WorkflowList
         End Get
@@ -52,7 +52,7 @@ Public Class DisplayWorkflowList
 
         _DisplayedWorkflows = TrackingDBFunctions.GetWorkflows(filter)
         For Each trackingInstance As SqlTrackingWorkflowInstance In _DisplayedWorkflows
-            Dim matchingWorkflow As Workflow = Me.FindWorkflow(trackingInstance)
+            Dim matchingWorkflow As Fundamentals.Model.Workflow.Workflow = Me.FindWorkflow(trackingInstance)
             _DisplayWorkflowItemBindingList.Add(New DisplayWorkflowItem(trackingInstance, matchingWorkflow))
         Next
         _DisplayWorkflowItemBindingList.Sort()
@@ -64,8 +64,8 @@ Public Class DisplayWorkflowList
     ''' they are reloaded once and searched again. Every unmatched instance causes one reload.
     ''' Returns Nothing when neither pass matches.
     ''' </summary>
-    Private Function FindWorkflow(ByVal trackingInstance As SqlTrackingWorkflowInstance) As Workflow
-        For Each candidate As Workflow In LoadedWorkflows
+    Private Function FindWorkflow(ByVal trackingInstance As SqlTrackingWorkflowInstance) As Fundamentals.Model.Workflow.Workflow
+        For Each candidate As Fundamentals.Model.Workflow.Workflow In LoadedWorkflows
             If trackingInstance.WorkflowType.Name.IndexOf(candidate.GUID) > 0 Then
                 Return candidate
             End If
@@ -73,7 +73,7 @@ Public Class DisplayWorkflowList
 
         ' Search in reloaded Workflows
         _WorkflowList = Nothing
-        For Each candidate As Workflow In LoadedWorkflows
+        For Each candidate As Fundamentals.Model.Workflow.Workflow In LoadedWorkflows
             If trackingInstance.WorkflowType.Name.IndexOf(candidate.GUID) > 0 Then
                 Return candidate
             End If
@@ -86,7 +86,7 @@ End Class
 Public Class DisplayWorkflowItemBindingList
     Inherits BindingListBase(Of DisplayWorkflowItem)
 
-    Public Sub Sort()
+    Public Overloads Sub Sort()
         MyBase.Sort("WorkflowInstanceInternalId", System.ComponentModel.ListSortDirection.Descending)
 
     End Sub

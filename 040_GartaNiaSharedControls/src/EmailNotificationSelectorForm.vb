@@ -235,7 +235,7 @@ Public Class EmailNotificationSelectorForm
     Private Sub FillControls()
         DateTypeComboBoxEx.Items.Clear()
         For Each i As NotificationDateType In AvailableDateTypes
-            DateTypeComboBoxEx.Items.Add(New ComboBoxItem(Of NotificationDateType)(i, EnumValueToString(i)))
+            DateTypeComboBoxEx.Items.Add(New ComboBoxItem(Of NotificationDateType)(i, Common.EnumValueToLabel.EnumValueToString(i)))
 
         Next
         ' Only fields of the date type are offered as the date source.

@@ -56,8 +56,8 @@ Public Class GartaNiaEmailEditor
     End Property
 
     <Xml.Serialization.XmlIgnore(), ComponentModel.Browsable(False), System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)> _
-    Public Property GartaNiaEmail As Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaEmail
-        Set(value As Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaEmail)
+    Public Property GartaNiaEmail As GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaEmail
+        Set(value As GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaEmail)
             _GartaNiaEmail = value
             ' Order matters: IsBodyHtml must be set before Body, because the Body setter writes to
             ' HtmlText or SimpleText depending on that flag. value must not be Nothing, since
@@ -72,7 +72,7 @@ Public Class GartaNiaEmailEditor
         Get
             ' Builds a new instance from the controls with only these six members filled. The
             ' object given to the setter is kept in _GartaNiaEmail but is not what is returned.
-            Return New Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaEmail() With {.Subject = Subject, .IsBodyHtml = IsBodyHtml, .Body = Body, .To = ToRecipients, .Cc = CCRecipients, .Bcc = BCCRecipients}
+            Return New GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaEmail() With {.Subject = Subject, .IsBodyHtml = IsBodyHtml, .Body = Body, .To = ToRecipients, .Cc = CCRecipients, .Bcc = BCCRecipients}
         End Get
     End Property
 
@@ -318,7 +318,7 @@ Public Class GartaNiaEmailEditor
                 End If
             End If
             For Each a As Fundamentals.Enums.Workflow.GartaniaEmailAttachmentType In AvailableAttachmentTypeList
-                WhatToSendComboBoxEx.Items.Add(New Fundamentals.ComboBoxItem(Of Fundamentals.Enums.Workflow.GartaniaEmailAttachmentType)(a, EnumValueToLabel.EnumValueToString(a)))
+                WhatToSendComboBoxEx.Items.Add(New Fundamentals.ComboBoxItem(Of Fundamentals.Enums.Workflow.GartaniaEmailAttachmentType)(a, Common.EnumValueToLabel.EnumValueToString(a)))
             Next
             WhatToSendComboBoxEx.Refresh()
         End If

@@ -25,7 +25,7 @@ Public Class LoadWorkflow
 
             ' An existing file is never overwritten. New bytes published under an unchanged file
             ' name do not replace the copy on disk.
-            If Not File.Exists(targetFileName) Then
+            If Not IO.File.Exists(targetFileName) Then
                 My.Computer.FileSystem.WriteAllBytes(targetFileName, version.PublishedFile, False)
             End If
         End If

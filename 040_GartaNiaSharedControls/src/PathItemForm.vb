@@ -13,7 +13,7 @@ Imports GartaNia.Fundamentals.Enums
 Public Class PathItemForm
 
     Public Property ErrorProvider() As ErrorProvider
-    Public Property PathItem() As Workflow.ActivitiesV1.UITypeEditors.Common.PathItem
+    Public Property PathItem() As GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.PathItem
 
 #Region " Form "
 
@@ -40,8 +40,8 @@ Public Class PathItemForm
 
         NameTextBoxX.Text = PathItem.Name
 
-        Dim list As New GartaNiaObjectList(Of FileType)
-        list.AddRange(FileType.LoadAll(GartaNia.Client.Common.MyApplication.Provider))
+        Dim list As New GartaNiaObjectList(Of Fundamentals.Model.FileType)
+        list.AddRange(Fundamentals.Model.FileType.LoadAll(GartaNia.Client.Common.MyApplication.Provider))
 
         ProjectTypeComboBoxEx.DataSource = list
         ' Clear the selection first so that only a file-type item shows a stored id. The value is

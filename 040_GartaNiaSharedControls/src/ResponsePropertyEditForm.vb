@@ -15,7 +15,7 @@ Imports GartaNia.Fundamentals.Model.Workflow
 ''' </summary>
 Public Class ResponsePropertyEditForm
 
-    Public Property ResponseProperty As ActivityDesigner.ExecuteWebRequest.Header
+    Public Property ResponseProperty As UITypeEditors.ActivityDesigner.ExecuteWebRequest.Header
     Public Property WorkflowProperties As GartaNiaObjectList(Of WorkflowVersionProperty)
 
     Private Sub ResponsePropertyEditForm_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load

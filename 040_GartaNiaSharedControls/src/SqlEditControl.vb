@@ -25,7 +25,7 @@ Public Class SqlEditControl
 #End Region
 
 #Region "Properties"
-    Public Property RecordId As Integer Implements IObjectWithMenu.RecordId
+    Public Property RecordId As Integer
         Get
             Return _RecordId
         End Get
@@ -34,7 +34,7 @@ Public Class SqlEditControl
         End Set
     End Property
 
-    Private Property TableId As TableId Implements IObjectWithMenu.TableId
+    Private Property TableId As TableId
         Get
             Return _TableId
         End Get
@@ -134,7 +134,7 @@ Public Class SqlEditControl
     End Sub
 
 
-    Public Sub MenuItemSelected(ByVal item As String)
+    Public Sub MenuItemSelected(ByVal item As String) Implements IObjectWithMenu.MenuItemSelected
         Dim insertStartPoint As Integer = SqlQueryEditor.SelectionStart
         If item = "[workflowStarterName]" OrElse item = "[workflowStarter]" OrElse item = "[baseObjectIdentifier]" Then
             SqlQueryEditor.InsertTextInLastDeterminedPosition(item)

@@ -3,25 +3,25 @@ Public Class WorkflowEmailDocumentListEditor
 
     Public Event DataChanged()
 
-    Private _WorkflowEmailDocumentList As Workflow.ActivitiesV1.UITypeEditors.Common.WorkflowEmailDocumentList
+    Private _WorkflowEmailDocumentList As GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.WorkflowEmailDocumentList
 
-    Private _WorkflowEmailDocumentListInitial As Workflow.ActivitiesV1.UITypeEditors.Common.WorkflowEmailDocumentList
+    Private _WorkflowEmailDocumentListInitial As GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.WorkflowEmailDocumentList
 
 
     <Xml.Serialization.XmlIgnore(), _
     ComponentModel.Browsable(False), _
     ComponentModel.DesignerSerializationVisibility(ComponentModel.DesignerSerializationVisibility.Hidden)> _
-    Public Property WorkflowEmailDocumentList() As Workflow.ActivitiesV1.UITypeEditors.Common.WorkflowEmailDocumentList
+    Public Property WorkflowEmailDocumentList() As GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.WorkflowEmailDocumentList
         Get
             ' Created on demand so Load, AddItem and the Nothing branch of the setter always get a
             ' list.
             If _WorkflowEmailDocumentList Is Nothing Then
-                _WorkflowEmailDocumentList = New Workflow.ActivitiesV1.UITypeEditors.Common.WorkflowEmailDocumentList
+                _WorkflowEmailDocumentList = New GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.WorkflowEmailDocumentList
             End If
 
             Return _WorkflowEmailDocumentList
         End Get
-        Set(value As Workflow.ActivitiesV1.UITypeEditors.Common.WorkflowEmailDocumentList)
+        Set(value As GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.WorkflowEmailDocumentList)
 
             ' Entries whose document no longer loads are removed from the passed-in list itself,
             ' so the caller's list is also changed. Setting Nothing only clears the working list
@@ -29,7 +29,7 @@ Public Class WorkflowEmailDocumentListEditor
             If value IsNot Nothing Then
                 Dim ids As Generic.List(Of String) = New Generic.List(Of String)
 
-                For Each emailPublisher As Workflow.ActivitiesV1.UITypeEditors.Common.WorkflowEmailDocument In value
+                For Each emailPublisher As GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.WorkflowEmailDocument In value
                     ids.Add(emailPublisher.Id.ToString())
                 Next
 
@@ -172,11 +172,11 @@ Public Class WorkflowEmailDocumentListEditor
         ' Column 3 is SendType by its place in the designer's column order. Moving it breaks this
         ' DirectCast. Send types other than the two below keep their raw value.
         If e.ColumnIndex = 3 Then
-            Dim sendType As Workflow.ActivitiesV1.DocumentVersionSendType = DirectCast(e.Value, Workflow.ActivitiesV1.DocumentVersionSendType)
+            Dim sendType As GartaNia.Workflow.ActivitiesV1.DocumentVersionSendType = DirectCast(e.Value, GartaNia.Workflow.ActivitiesV1.DocumentVersionSendType)
 
-            If sendType = Workflow.ActivitiesV1.DocumentVersionSendType.ActiveVersion Then
+            If sendType = GartaNia.Workflow.ActivitiesV1.DocumentVersionSendType.ActiveVersion Then
                 e.Value = Fundamentals.Label.GetLabel("@General_ActiveVersion")
-            ElseIf sendType = Workflow.ActivitiesV1.DocumentVersionSendType.LatestVersion Then
+            ElseIf sendType = GartaNia.Workflow.ActivitiesV1.DocumentVersionSendType.LatestVersion Then
                 e.Value = Fundamentals.Label.GetLabel("@Workflow_LatestVersion")
             End If
         End If

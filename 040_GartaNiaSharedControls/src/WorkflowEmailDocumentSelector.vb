@@ -4,8 +4,8 @@ Imports GartaNia.Client.Common
 Public Class WorkflowEmailDocumentSelector
 
 #Region "Class variables"
-    Private _WorkflowEmailDocument As Workflow.ActivitiesV1.UITypeEditors.Common.WorkflowEmailDocument
-    Public ReadOnly Property WorkflowEmailDocument() As Workflow.ActivitiesV1.UITypeEditors.Common.WorkflowEmailDocument
+    Private _WorkflowEmailDocument As GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.WorkflowEmailDocument
+    Public ReadOnly Property WorkflowEmailDocument() As GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.WorkflowEmailDocument
         Get
             Return _WorkflowEmailDocument
         End Get
@@ -29,12 +29,12 @@ Public Class WorkflowEmailDocumentSelector
     ''' Until Add succeeds, the property returns this same object, so Cancel hands it back
     ''' unchanged.
     ''' </summary>
-    Public Sub New(ByVal workflowEmailDocument As Workflow.ActivitiesV1.UITypeEditors.Common.WorkflowEmailDocument)
+    Public Sub New(ByVal workflowEmailDocument As GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.WorkflowEmailDocument)
         Me.New()
         _WorkflowEmailDocument = workflowEmailDocument
         With _WorkflowEmailDocument
             'Set document version type to send
-            If _WorkflowEmailDocument.SendType = Workflow.ActivitiesV1.DocumentVersionSendType.ActiveVersion Then
+            If _WorkflowEmailDocument.SendType = GartaNia.Workflow.ActivitiesV1.DocumentVersionSendType.ActiveVersion Then
                 ActiveVersionCheckBox.Checked = True
             Else
                 LatestVersionCheckBox.Checked = True
@@ -56,7 +56,7 @@ Public Class WorkflowEmailDocumentSelector
     Private Function CreateWorkflowEmailDocument() As Boolean
         ' The property is replaced before the selection check, so after a failed Add it holds a
         ' new document, not the one passed in.
-        _WorkflowEmailDocument = New Workflow.ActivitiesV1.UITypeEditors.Common.WorkflowEmailDocument
+        _WorkflowEmailDocument = New GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.WorkflowEmailDocument
         With _WorkflowEmailDocument
             'Check if document path is selected
             If DocumentNodePicker.SelectedNode Is Nothing Then
@@ -67,9 +67,9 @@ Public Class WorkflowEmailDocumentSelector
             .Id = Me.DocumentNodePicker.SelectedNode.Id
             ' Any state other than Latest checked is sent as the active version.
             If LatestVersionCheckBox.Checked Then
-                .SendType = Workflow.ActivitiesV1.DocumentVersionSendType.LatestVersion
+                .SendType = GartaNia.Workflow.ActivitiesV1.DocumentVersionSendType.LatestVersion
             Else
-                .SendType = Workflow.ActivitiesV1.DocumentVersionSendType.ActiveVersion
+                .SendType = GartaNia.Workflow.ActivitiesV1.DocumentVersionSendType.ActiveVersion
             End If
             .Location = Me.DocumentNodePicker.SelectedNode.Path
             .Title = Me.DocumentNodePicker.SelectedNode.Name

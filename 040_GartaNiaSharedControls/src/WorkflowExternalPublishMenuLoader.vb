@@ -6,7 +6,7 @@ Imports GartaNia.Fundamentals.Model
 Public Class WorkflowExternalPublishMenuLoader
     Inherits Client.UserInterface.Forms.ExternalPublish.ExternalPublishMenuLoader
 
-    Sub New(ByVal objectWithMenu As Client.UserInterface.Forms.ExternalPublish.IObjectWithMenu)
+    Sub New(ByVal objectWithMenu As IObjectWithMenu)
         MyBase.New(objectWithMenu)
     End Sub
 

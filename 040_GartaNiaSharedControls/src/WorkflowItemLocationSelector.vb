@@ -26,7 +26,7 @@ Public Class WorkflowItemLocationSelector
     End Property
     Private _WorkflowBaseTableId As TableId = TableId.NONE
     <System.ComponentModel.DefaultValue(5)>
-    Public ReadOnly Property ObjectToLocate As TableId = TableId.NONE
+    Public Property ObjectToLocate As TableId = TableId.NONE
     <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden),
      System.ComponentModel.Browsable(False)>
     Public Property ObjectToLocateStrict As Boolean = False

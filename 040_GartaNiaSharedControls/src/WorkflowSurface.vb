@@ -25,8 +25,8 @@ Public Class WorkflowSurface
 
         If Not CurrentDesignerInstance Is Nothing Then
             For Each activity As IGartaNiaEventActivity In CurrentDesignerInstance.EventNumberToActivityDictionary.Values
-                If TypeOf activity Is Workflow.ActivitiesV1.SendFormActivity Then
-                    Dim sendFormActivity As Workflow.ActivitiesV1.SendFormActivity = CType(activity, Workflow.ActivitiesV1.SendFormActivity)
+                If TypeOf activity Is GartaNia.Workflow.ActivitiesV1.SendFormActivity Then
+                    Dim sendFormActivity As GartaNia.Workflow.ActivitiesV1.SendFormActivity = CType(activity, GartaNia.Workflow.ActivitiesV1.SendFormActivity)
                     If sendFormActivity.Data.FormId > 0 Then
                         If Not _FormIdToFormFieldsDictionary.ContainsKey(sendFormActivity.Data.FormId) Then
                             _FormIdToFormFieldsDictionary.Add(sendFormActivity.Data.FormId, MetaForms.Field.LoadByFormIdToDictionary(provider, sendFormActivity.Data.FormId))
@@ -106,7 +106,7 @@ Public Class WorkflowSurface
         CurrentDesignerInstance = Nothing
     End Sub
 
-    Public Overrides Sub AddActivity(activity As Activity, isDesignerMode As Boolean)
+    Public Overrides Sub AddActivity(activity As System.Workflow.ComponentModel.Activity, isDesignerMode As Boolean)
         If isDesignerMode <> _IsDesignerMode Then
             Return
         End If
@@ -124,17 +124,17 @@ Public Class WorkflowSurface
         RegisterActivityWithEvent(activity)
 
         If Not _CustomCodeTypeDeclaration Is Nothing _
-         AndAlso TypeOf activity Is Workflow.ActivitiesV1.ICustomCodeContainer Then
-            CType(activity, Workflow.ActivitiesV1.ICustomCodeContainer).AddCode(_CustomCodeTypeDeclaration)
+         AndAlso TypeOf activity Is GartaNia.Workflow.ActivitiesV1.ICustomCodeContainer Then
+            CType(activity, GartaNia.Workflow.ActivitiesV1.ICustomCodeContainer).AddCode(_CustomCodeTypeDeclaration)
         End If
     End Sub
 
-    Public Sub RefreshActivity(activity As Activity)
+    Public Sub RefreshActivity(activity As System.Workflow.ComponentModel.Activity)
         RemoveActivity(activity)
         AddActivity(activity, True)
     End Sub
 
-    Public Sub RemoveActivity(activity As Activity)
+    Public Sub RemoveActivity(activity As System.Workflow.ComponentModel.Activity)
         If _NotProcessedActivities.Contains(activity) Then
             _NotProcessedActivities.Remove(activity)
         End If
@@ -143,8 +143,8 @@ Public Class WorkflowSurface
 
 
         If Not _CustomCodeTypeDeclaration Is Nothing _
-         AndAlso TypeOf activity Is Workflow.ActivitiesV1.ICustomCodeContainer Then
-            CType(activity, Workflow.ActivitiesV1.ICustomCodeContainer).RemoveCode(_CustomCodeTypeDeclaration)
+         AndAlso TypeOf activity Is GartaNia.Workflow.ActivitiesV1.ICustomCodeContainer Then
+            CType(activity, GartaNia.Workflow.ActivitiesV1.ICustomCodeContainer).RemoveCode(_CustomCodeTypeDeclaration)
         End If
     End Sub
 
@@ -171,7 +171,7 @@ Public Class WorkflowSurface
         Return result
     End Function
 
-    Private Sub RegisterActivityWithEvent(activity As Activity)
+    Private Sub RegisterActivityWithEvent(activity As System.Workflow.ComponentModel.Activity)
         If Not TypeOf activity Is IGartaNiaEventActivity Then
             Return
         End If
@@ -214,7 +214,7 @@ Public Class WorkflowSurface
         Return 0
     End Function
 
-    Public Sub UnregisterActivityWithEvent(activity As Activity)
+    Public Sub UnregisterActivityWithEvent(activity As System.Workflow.ComponentModel.Activity)
         If Not TypeOf activity Is IGartaNiaEventActivity Then
             Return
         End If
@@ -234,7 +234,7 @@ Public Class WorkflowSurface
 #End Region
 
 #Region "Private members"
-    Private _NotProcessedActivities As New List(Of Activity)
+    Private _NotProcessedActivities As New List(Of System.Workflow.ComponentModel.Activity)
 
     Private _CustomCodeTypeDeclaration As CustomCodeTypeDeclaration
 

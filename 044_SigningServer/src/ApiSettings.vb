@@ -60,7 +60,7 @@ Public Class ApiSettings
                     Dim languageSetting As GartaNia.Fundamentals.Model.Setting.Setting
                     languageSetting = GartaNia.Fundamentals.Model.Settings.AllSettings(GartaNia.Fundamentals.Model.Setting.SettingEnum.SigningLanguageId)
                     If languageSetting IsNot Nothing AndAlso languageSetting.Value IsNot Nothing Then
-                        Dim language_id As Integer = CType(languageSetting.Value, GartaNia.Fundamentals.Model.Setting.GartaNiaObjectListValue(Of GartaNia.Fundamentals.Model.Localization.Language)).Value(GartaNia.Fundamentals.Model.Setting.TypeSetting.General, False)
+                        Dim language_id As Integer = CType(languageSetting.Value, GartaNia.Fundamentals.Model.Setting.GartaNiaObjectListValue(Of GartaNia.Fundamentals.Model.Localization.Language)).Value(GartaNia.Fundamentals.Model.Setting.TypeSetting.AdminSetting, False)
                         ' GetName returns Nothing for an id the Languages enum does not define,
                         ' which leaves the language empty.
                         Dim language_name As String = System.Enum.GetName(GetType(GartaNia.Fundamentals.Enums.Languages), language_id)

@@ -86,7 +86,7 @@ Public Class CommonMethods
         Try
             Dim setting As GartaNia.Fundamentals.Model.Setting.Setting = GartaNia.Fundamentals.Model.Settings.AllSettings(GartaNia.Fundamentals.Model.Setting.SettingEnum.SigningAPIUrl)
             If setting IsNot Nothing AndAlso setting.Value IsNot Nothing Then
-                result = CType(setting.Value, GartaNia.Fundamentals.Model.Setting.StringValue).Value(GartaNia.Fundamentals.Model.Setting.TypeSetting.General)
+                result = CType(setting.Value, GartaNia.Fundamentals.Model.Setting.StringValue).Value(GartaNia.Fundamentals.Model.Setting.TypeSetting.AdminSetting)
             End If
         Catch
             result = String.Empty
@@ -107,7 +107,7 @@ Public Class CommonMethods
             If InstallationId = 0 Then
                 Dim setting As GartaNia.Fundamentals.Model.Setting.Setting = GartaNia.Fundamentals.Model.Settings.AllSettings(GartaNia.Fundamentals.Model.Setting.SettingEnum.SigningInstallationId)
                 If setting IsNot Nothing AndAlso setting.Value IsNot Nothing Then
-                    InstallationId = CType(setting.Value, GartaNia.Fundamentals.Model.Setting.IntegerValue).Value(GartaNia.Fundamentals.Model.Setting.TypeSetting.General)
+                    InstallationId = CType(setting.Value, GartaNia.Fundamentals.Model.Setting.IntegerValue).Value(GartaNia.Fundamentals.Model.Setting.TypeSetting.AdminSetting)
                 End If
             End If
         Catch
@@ -121,7 +121,7 @@ Public Class CommonMethods
             Try
                 Dim setting As GartaNia.Fundamentals.Model.Setting.Setting = GartaNia.Fundamentals.Model.Settings.AllSettings(GartaNia.Fundamentals.Model.Setting.SettingEnum.SigningAPIKey)
                 If setting IsNot Nothing AndAlso setting.Value IsNot Nothing Then
-                    InstallationApiKey = CType(setting.Value, GartaNia.Fundamentals.Model.Setting.StringValue).Value(GartaNia.Fundamentals.Model.Setting.TypeSetting.General)
+                    InstallationApiKey = CType(setting.Value, GartaNia.Fundamentals.Model.Setting.StringValue).Value(GartaNia.Fundamentals.Model.Setting.TypeSetting.AdminSetting)
                 End If
             Catch
                 InstallationApiKey = String.Empty

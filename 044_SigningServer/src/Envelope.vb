@@ -136,7 +136,7 @@ Public Class Envelope
         Try
             Dim allIds As String = GetIdsToString(envelopes)
             ' Ids are joined with commas and no spaces, for example "id1,id2".
-            serializedJsonString = "{""envelopes"": """ & allIds & """}"""
+            serializedJsonString = "{""envelopes"": """ & allIds & """}"
             jsonResponse = CommonMethods.ExecuteApiRequest_Post(ENVELOPE_ENTITY_NAME, serializedJsonString, ENVELOPE_STATUS_SUFFIX)
             If String.IsNullOrEmpty(jsonResponse) Then
                 resultOfGetEnvelopesStatus = ResultOfGetEnvelopesStatus.EmptyJsonResponse

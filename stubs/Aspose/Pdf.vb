@@ -165,6 +165,8 @@ Namespace Aspose.Pdf
         Public Property Alignment As HorizontalAlignment = HorizontalAlignment.Left
         Public Property Border As BorderInfo
         Public Property DefaultCellBorder As BorderInfo
+        ''' <summary>How many first rows repeat at the top of each further page the table runs onto.</summary>
+        Public Property RepeatingRowsCount As Integer
 
         ''' <summary>The height the table takes when laid out at its column widths.</summary>
         Public Function GetHeight(page As Page) As Double
@@ -561,6 +563,7 @@ Namespace Aspose.Pdf
                         Dim widths = ColumnWidthsOf(table, width)
                         Dim left = m.Left
                         If table.Alignment = HorizontalAlignment.Center Then left += (width - widths.Sum()) / 2
+                        Dim repeated = table.Rows.Take(Math.Max(0, table.RepeatingRowsCount)).ToList()
                         For Each row In table.Rows
                             Dim h = RowHeight(table, row, widths)
                             If y + h > current.PageInfo.Height - m.Bottom AndAlso y > m.Top Then
@@ -568,6 +571,13 @@ Namespace Aspose.Pdf
                                 current = NextPage(document, current, page, overflow)
                                 gfx = PxD.XGraphics.FromPdfPage(current.PdfPage, PxD.XGraphicsPdfPageOptions.Append)
                                 y = m.Top
+                                If Not repeated.Contains(row) Then
+                                    For Each headRow In repeated
+                                        Dim hh = RowHeight(table, headRow, widths)
+                                        DrawRow(gfx, table, headRow, widths, left, y, hh)
+                                        y += hh
+                                    Next
+                                End If
                             End If
                             DrawRow(gfx, table, row, widths, left, y, h)
                             y += h

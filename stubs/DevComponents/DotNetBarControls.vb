@@ -27,6 +27,21 @@ Namespace DevComponents.DotNetBar.Controls
         Public Property WatermarkEnabled As Boolean = True
         Public Property WatermarkText As String = ""
         Public ReadOnly Property ButtonCustom As New InputButtonSettings
+        ''' <summary>Back color while disabled; Empty keeps the system's disabled color.</summary>
+        Public Property DisabledBackColor As Color
+        Private _enabledBackColor As Color
+
+        Protected Overrides Sub OnEnabledChanged(e As EventArgs)
+            If Not DisabledBackColor.IsEmpty Then
+                If Enabled Then
+                    BackColor = _enabledBackColor
+                Else
+                    _enabledBackColor = BackColor
+                    BackColor = DisabledBackColor
+                End If
+            End If
+            MyBase.OnEnabledChanged(e)
+        End Sub
 
         Protected Overrides Sub OnKeyPress(e As KeyPressEventArgs)
             If PreventEnterBeep AndAlso e.KeyChar = ChrW(13) AndAlso Not Multiline Then e.Handled = True

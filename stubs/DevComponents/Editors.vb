@@ -12,6 +12,13 @@ Namespace DevComponents.Editors
         Public Property Tag As Object
         Public Property FontSize As Single
 
+        Public Sub New()
+        End Sub
+
+        Public Sub New(text As String)
+            Me.Text = text
+        End Sub
+
         Friend Sub RaiseClick()
             RaiseEvent Click(Me, EventArgs.Empty)
         End Sub

@@ -274,10 +274,14 @@ Namespace DevComponents.DotNetBar
             End Set
         End Property
 
-        Public ReadOnly Property Displayed As Boolean
+        ''' <summary>True while the item is shown; setting False hides its view.</summary>
+        Public Property Displayed As Boolean
             Get
                 Return View IsNot Nothing AndAlso View.Visible
             End Get
+            Set(value As Boolean)
+                If Not value AndAlso View IsNot Nothing Then View.Visible = False
+            End Set
         End Property
 
         ''' <summary>Raises Click as when the user clicks the item.</summary>

@@ -43,8 +43,22 @@ Namespace SharedControls
         <System.Xml.Serialization.XmlElement("TypeMember")>
         Public Property TypeMember As Integer = -1
 
+        ''' <summary>
+        ''' Only the number is written to XML, so the stored value does not depend on which of the
+        ''' field type's names it has.
+        ''' </summary>
         <System.Xml.Serialization.XmlElement("BaseFieldType")>
+        Public Property BaseFieldTypeInteger As Integer
+
+        <System.Xml.Serialization.XmlIgnore()>
         Public Property BaseFieldType As Fundamentals.Enums.Designer.BaseFieldType
+            Get
+                Return CType(BaseFieldTypeInteger, Fundamentals.Enums.Designer.BaseFieldType)
+            End Get
+            Set(value As Fundamentals.Enums.Designer.BaseFieldType)
+                BaseFieldTypeInteger = CInt(value)
+            End Set
+        End Property
 
         ''' <summary>
         ''' Set by the condition editor before ToCodeString, to ask for Visual Basic code.

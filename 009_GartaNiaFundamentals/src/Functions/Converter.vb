@@ -21,7 +21,7 @@ Public Class Converter
             ' Each character of valueDelimiter is a separator on its own. Empty entries are
             ' dropped, so a trailing delimiter adds nothing. A non-numeric item makes
             ' Convert.ToInt32 throw.
-            .AddRange((From item In value.Split(valueDelimiter.ToCharArray(), StringSplitOptions.RemoveEmptyEntries) Select Convert.ToInt32(item)))
+            .AddRange((From item In value.Split(valueDelimiter.ToCharArray(), StringSplitOptions.RemoveEmptyEntries) Select System.Convert.ToInt32(item)))
         End With
 
         Return gartaNiaObjectList

@@ -187,7 +187,7 @@ Public Class File
         Try
             Dim fs As New FileStream(filename, FileMode.Open, FileAccess.Read)
             ReDim ar(fs.Length - 1)
-            fs.Read(ar, 0, Convert.ToInt32(fs.Length))
+            fs.Read(ar, 0, System.Convert.ToInt32(fs.Length))
             fs.Close()
         Catch
         End Try

@@ -22,7 +22,7 @@ Namespace Functions
                 TDES.Mode = CipherMode.ECB
                 Dim cryptByte As Byte() = TDES.CreateEncryptor().TransformFinalBlock(bytes, 0, bytes.Length)
                 Dim unicode As New System.Text.UnicodeEncoding()
-                Return Convert.ToBase64String(cryptByte) & END_TAG
+                Return System.Convert.ToBase64String(cryptByte) & END_TAG
             Catch ex As Exception
                 Return String.Empty
             End Try
@@ -42,7 +42,7 @@ Namespace Functions
             cryptString = cryptString.Remove(tagIndex, END_TAG.Length)
 
             Try
-                Return DecryptData(Convert.FromBase64String(cryptString), KEY_ENCRYPT)
+                Return DecryptData(System.Convert.FromBase64String(cryptString), KEY_ENCRYPT)
             Catch ex As Exception
                 Return String.Empty
             End Try

@@ -61,11 +61,11 @@ Public Class [String](Of T)
             If Not String.IsNullOrEmpty(stringList(index)) Then
                 Dim enumValue As T
                 If Not GetType(T).Equals(GetType(GartaNia.Fundamentals.Model.Log.LogEntry.ActionType)) Then
-                    enumValue = DirectCast(Convert.ChangeType(stringList(index), GetType(T)), T)
+                    enumValue = DirectCast(System.Convert.ChangeType(stringList(index), GetType(T)), T)
                 Else
                     ' ActionType is rebuilt from its number because Convert.ChangeType cannot turn
                     ' a string into an enum. Non-numeric text makes CInt throw.
-                    enumValue = DirectCast(Convert.ChangeType(CType(CInt(stringList(index)), GartaNia.Fundamentals.Model.Log.LogEntry.ActionType), GetType(T)), T)
+                    enumValue = DirectCast(System.Convert.ChangeType(CType(CInt(stringList(index)), GartaNia.Fundamentals.Model.Log.LogEntry.ActionType), GetType(T)), T)
                 End If
                 result.Add(enumValue)
             End If

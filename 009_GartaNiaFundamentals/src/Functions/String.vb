@@ -56,7 +56,7 @@ Namespace Functions
         ''' Removes one trailing NUL character (code 0), not the digit "0". Nothing returns "".
         ''' </summary>
         Public Shared Function RemoveTrailingZero(ByVal input As String) As String
-            If Not String.IsNullOrEmpty(input) AndAlso Convert.ToInt32(input(input.Length - 1)) = 0 Then
+            If Not String.IsNullOrEmpty(input) AndAlso System.Convert.ToInt32(input(input.Length - 1)) = 0 Then
                 input = input.Substring(0, input.Length - 1)
             ElseIf String.IsNullOrEmpty(input) Then
                 input = ""
@@ -487,7 +487,7 @@ Namespace Functions
             inputString = System.Text.RegularExpressions.Regex.Replace(inputString, "&#xFFF([E-F]{1});", replaceTo)
             Dim tempInputString() As Char = inputString.ToCharArray()
             For Each c As Char In tempInputString
-                Dim intC As Integer = Convert.ToInt32(c)
+                Dim intC As Integer = System.Convert.ToInt32(c)
                 ' Replace removes every occurrence at the first hit, so later copies of the same
                 ' character find nothing to replace.
                 If (intC >= &H0 AndAlso intC <= &H8) OrElse (intC >= &HB AndAlso intC <= &HC) OrElse (intC >= &HE AndAlso intC <= &H1F) OrElse (intC >= &HD800 AndAlso intC <= &HD999) OrElse (intC >= &HFFFE AndAlso intC <= &HFFFF) Then
@@ -511,7 +511,7 @@ Namespace Functions
             Dim c As Char
             For i As Integer = 0 To textToEncrypt.Length - 1
                 c = sb(i)
-                c = ChrW(Convert.ToInt32(c) Xor key)
+                c = ChrW(System.Convert.ToInt32(c) Xor key)
                 result.Append(c)
             Next
             Return result.ToString
@@ -615,7 +615,7 @@ Namespace Functions
             sb.AppendLine(str + String.Format("({0})", str.Length))
             For i As Integer = 0 To str.Length - 1
                 Dim c As Char = str(i)
-                sb.Append(c + String.Format("({0});", Convert.ToInt32(c)))
+                sb.Append(c + String.Format("({0});", System.Convert.ToInt32(c)))
             Next
             If sb.ToString().EndsWith(";") Then
                 sb.Length -= 1
@@ -633,7 +633,7 @@ Namespace Functions
             Dim sb As New StringBuilder
             For i As Integer = 0 To str.Length - 1
                 Dim c As Char = str(i)
-                sb.Append(Convert.ToInt32(c).ToString() + ";")
+                sb.Append(System.Convert.ToInt32(c).ToString() + ";")
             Next
             If sb.ToString().EndsWith(";") Then
                 sb.Length -= 1

@@ -148,7 +148,7 @@ Namespace Model
             If document Is Nothing Then
                 Return fieldNames
             End If
-            Dim fields = Field.LoadByType(provider, Enums.Designer.BaseFieldType.Unique_Identifier_Key)
+            Dim fields = GartaNia.Fundamentals.Model.MetaForms.Field.LoadByType(provider, Enums.Designer.BaseFieldType.Unique_Identifier_Key)
             Dim fieldExtractor = New FieldExtractor(document, True, fields)
             fieldExtractor.Provider = provider
             ' Custom data is read from a copy freshly loaded by Id, not from the passed instance,
@@ -226,7 +226,7 @@ Namespace Model
 #Region " Update states "
 		
 		Private Function FindMetaFormsField(ByVal fieldName As String, ByVal allMetaFormsFields As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field)) As GartaNia.Fundamentals.Model.MetaForms.Field
-			For Each field As Field In allMetaFormsFields
+			For Each field As GartaNia.Fundamentals.Model.MetaForms.Field In allMetaFormsFields
 				' Only the stored name is lower-cased, so the caller must pass fieldName in lower
 				' case or nothing will match.
 				If field.Name.ToLower() = fieldName Then
@@ -631,7 +631,7 @@ Namespace Model
             Return GetFileName(value, version, userTemplatePath, documentExtension, isLetterMergeSource, license, isDigital, False, 50)
         End Function
 
-		Public Function GetFileName(ByVal settingValue As Value, ByVal version As String, ByVal userTemplatePath As String, ByVal documentExtension As String, ByVal isLetterMergeSource As Boolean, ByVal license As License.License, ByVal isDigitalMailDocument As Boolean, Optional ByVal ignoreNamingTags As Boolean = False, Optional ByVal cutLength As Integer = 50) As String
+		Public Function GetFileName(ByVal settingValue As Model.Setting.Value, ByVal version As String, ByVal userTemplatePath As String, ByVal documentExtension As String, ByVal isLetterMergeSource As Boolean, ByVal license As License.License, ByVal isDigitalMailDocument As Boolean, Optional ByVal ignoreNamingTags As Boolean = False, Optional ByVal cutLength As Integer = 50) As String
 			Dim pattern As String = Nothing
 			If settingValue IsNot Nothing Then
 				' Only the user value of the setting is used; a missing setting or value gives an

@@ -8,8 +8,8 @@ Public Class CustomTimePeriod
     Inherits GartaNiaObject
     Private Shared MinSqlDate As Date
     Private _CustomTimePeriodId As Integer
-    Public Shared DateMinValue As Date = General.MIN_DATE
-    Public Shared DateMaxValue As Date = General.MAX_DATE
+    Public Shared DateMinValue As Date = GartaNia.Fundamentals.General.MIN_DATE
+    Public Shared DateMaxValue As Date = GartaNia.Fundamentals.General.MAX_DATE
     Public Const CONST_NAME_MAX_LENGTH As Integer = 100
 
     Private _Name As String

@@ -72,7 +72,7 @@ Namespace Model
 
             Dim resultBoolean = IsSigningSupportedDocumentExtension(document.Extension)
             If resultBoolean Then
-                If document.Type = DocumentType.Document OrElse document.Type = DocumentType.Template Then
+                If document.Type = DocumentType.Document OrElse document.Type = Enums.DocumentType.Template Then
                     resultBoolean = True
                 Else
                     resultBoolean = False
@@ -158,7 +158,7 @@ Namespace Model
         Property DebugGetString As String
             Get
                 If String.IsNullOrEmpty(_DebugGetString) Then
-                    Dim stbuilder As New Text.StringBuilder
+                    Dim stbuilder As New System.Text.StringBuilder
                     Try
                         If Id > 0 Then
                             stbuilder.AppendLine($"DocumentId: {Id.ToString}")
@@ -202,7 +202,7 @@ Namespace Model
                 If String.IsNullOrEmpty(_DebugGuidAndTimeCreate) Then
                     Try
                         Dim strGuidV4 = System.Guid.NewGuid.ToString.Replace("-", "")
-                        Dim strStartTime = DateTime.Now.ToString("HHmmss")
+                        Dim strStartTime = System.DateTime.Now.ToString("HHmmss")
                         _DebugGuidAndTimeCreate = $"{strStartTime}_{strGuidV4}"
                     Catch ex As Exception
                         _DebugGuidAndTimeCreate = "DEBUG_DEBUGGUIDANDTIMECREATE_IF_ERROR"

@@ -45,7 +45,7 @@ Partial Public Class Document
 
             ' This handles an unsaved, non-template document with a nonzero type. Its items come
             ' only from the taxonomy types linked to its document type.
-            If isLoadJournalItems AndAlso _JournalItems Is Nothing AndAlso _Id = 0 AndAlso _Type <> DocumentType.Template And (Type <> 0) Then
+            If isLoadJournalItems AndAlso _JournalItems Is Nothing AndAlso _Id = 0 AndAlso _Type <> Enums.DocumentType.Template And (Type <> 0) Then
 
 
                 Dim documentTypes As GartaNiaObjectList(Of TaxonomyType) = TaxonomyType.LoadByParent(Provider, TableId.DocumentType, _DocumentTypeId)
@@ -59,7 +59,7 @@ Partial Public Class Document
 
             ' This handles an unsaved, non-template document of type 0. It gets the document-type
             ' taxonomies first, then adds the template's selection.
-            If isLoadJournalItems AndAlso _JournalItems Is Nothing AndAlso _Id = 0 AndAlso _Type <> DocumentType.Template And Type = 0 Then
+            If isLoadJournalItems AndAlso _JournalItems Is Nothing AndAlso _Id = 0 AndAlso _Type <> Enums.DocumentType.Template And Type = 0 Then
                 Dim documentTypes = TaxonomyType.LoadByParent(Provider, TableId.DocumentType, _DocumentTypeId)
                 If (Not documentTypes Is Nothing) AndAlso (documentTypes.Count > 0) Then
                     _JournalItems = New GartaNiaObjectList(Of HierachyItems.Taxonomy.Item)
@@ -124,7 +124,7 @@ Partial Public Class Document
         End Set
     End Property
 
-    Public Property PartList As GartaNiaObjectList(Of Part.Part)
+    Public Property PartList As GartaNiaObjectList(Of Part.Part) Implements Interfaces.IObjectWithParts.PartList
         Get
             Return Parts(True)
         End Get
@@ -250,14 +250,14 @@ Partial Public Class Document
             ' The year folder comes from the current clock, not from the document, so the same
             ' document maps to a different folder once the year changes. A four-digit year yields
             ' its last two digits.
-            res = System.IO.Path.Combine(res, DateTime.Now.Year.ToString.Substring(2))
+            res = System.IO.Path.Combine(res, System.DateTime.Now.Year.ToString.Substring(2))
             res = System.IO.Path.Combine(res, fixedNumber)
             Return res
 
         End Get
     End Property
 
-    Public ReadOnly Property HomeDirectoryFilePath(pathType As PathType, version As String, user As User, license As License) As String
+    Public ReadOnly Property HomeDirectoryFilePath(pathType As PathType, version As String, user As User, license As Model.License.License) As String
         Get
             Dim path = HomeDirectoryPath(pathType, user)
             ' The file name comes from the class's default indexed property and is joined to the
@@ -270,7 +270,7 @@ Partial Public Class Document
     ''' <summary>
     ''' Same as HomeDirectoryPath but here we look in edit-> Draft instead - do not return null here!
     ''' </summary>
-    Public ReadOnly Property GetDestinationContentPath(license As License, version As String) As String
+    Public ReadOnly Property GetDestinationContentPath(license As Model.License.License, version As String) As String
         Get
             Dim path As String = ""
             ' Without a logged-in user this returns an empty string rather than Nothing.
@@ -306,7 +306,7 @@ Partial Public Class Document
 
                     ' Templates and documents without a file use the template number series. Other
                     ' documents take the series from their file's file type.
-                    If Type = DocumentType.Template Or FileId <= 0 Then
+                    If Type = Enums.DocumentType.Template Or FileId <= 0 Then
                         series = NumberSeries.GetTemplateNumberSeries(Provider)
                     Else
 
@@ -360,7 +360,7 @@ Partial Public Class Document
             FixFileName(fixedNumber)
 
             res = System.IO.Path.Combine(res, NumberSeriesDisplayName(True))
-            res = System.IO.Path.Combine(res, DateTime.Now.Year.ToString.Substring(2))
+            res = System.IO.Path.Combine(res, System.DateTime.Now.Year.ToString.Substring(2))
             res = System.IO.Path.Combine(res, fixedNumber)
 
             Return res
@@ -460,12 +460,12 @@ Partial Public Class Document
     ''' </summary>
     Public Property ReadOnlyExtension As Boolean
 
-    Public Property DeletedDate As DateTime
-    Public Property DeletedDate_LocalTime As DateTime
+    Public Property DeletedDate As System.DateTime
+    Public Property DeletedDate_LocalTime As System.DateTime
         Get
             Return DeletedDate.ToLocalTime
         End Get
-        Set(Value As DateTime)
+        Set(Value As System.DateTime)
             ' The date is stored in UTC. A value of kind Unspecified is treated as local time by
             ' ToUniversalTime, and a Utc value passes through unchanged.
             DeletedDate = Value.ToUniversalTime
@@ -500,14 +500,14 @@ Partial Public Class Document
     Public Property UploadFile As String
 
 #Region "Properties below is only stored/used for the microsoft office extension add-in"
-    Public Property Properties_LastEdited As DateTime
+    Public Property Properties_LastEdited As System.DateTime
 
 
-    Public Property Properties_LastEdited_LocalTime As DateTime
+    Public Property Properties_LastEdited_LocalTime As System.DateTime
         Get
             Return Properties_LastEdited.ToLocalTime
         End Get
-        Set(Value As DateTime)
+        Set(Value As System.DateTime)
             Properties_LastEdited = Value.ToUniversalTime
         End Set
     End Property
@@ -565,7 +565,7 @@ Partial Public Class Document
 
                 ' Only merge documents or merge templates placed directly under a section or
                 ' folder section can be letter merge sources.
-                If Me.ParentType = NodeType.Section OrElse Me.ParentType = NodeType.FolderSection Then
+                If Me.ParentType = GartaNia.Fundamentals.Enums.NodeType.Section OrElse Me.ParentType = GartaNia.Fundamentals.Enums.NodeType.FolderSection Then
                     Return Document.IsLetterMergeSourceDocumentExtension(Me.Extension)
                 End If
             End If
@@ -685,7 +685,7 @@ Partial Public Class Document
     Public Function IsDocumentMailList() As Boolean
         ' A document under a section takes its answer from the parent document. This repeats up
         ' the chain while the parents are sections, and a missing parent gives False.
-        If ParentType = NodeType.Section Then
+        If ParentType = GartaNia.Fundamentals.Enums.NodeType.Section Then
             Dim doc = Document.LoadById(Provider, ParentId, False, False, False, False, False, False, False)
             If Not doc Is Nothing Then
                 Return doc.IsDocumentMailList
@@ -695,7 +695,7 @@ Partial Public Class Document
         End If
         ' Otherwise a mail-list document is one with no file, placed under an Email node, with a
         ' mail list id set.
-        Return FileId = 0 And ParentType = NodeType.Email And MailListId > 0
+        Return FileId = 0 And ParentType = GartaNia.Fundamentals.Enums.NodeType.Email And MailListId > 0
     End Function
 
     ''' <summary>
@@ -758,7 +758,7 @@ Partial Public Class Document
     ''' CheckOutDate Property
     ''' </summary>
     ''' ---------------------------------------------------------------------------------------------
-    Public Property CheckOutDate As DateTime
+    Public Property CheckOutDate As System.DateTime
 
 
     ''' ---------------------------------------------------------------------------------------------
@@ -766,11 +766,11 @@ Partial Public Class Document
     ''' CheckOutDate_LocalTime Property
     ''' </summary>
     ''' ---------------------------------------------------------------------------------------------
-    Public Property CheckOutDate_LocalTime As DateTime
+    Public Property CheckOutDate_LocalTime As System.DateTime
         Get
             Return CheckOutDate.ToLocalTime
         End Get
-        Set(value As DateTime)
+        Set(value As System.DateTime)
             ' The date is stored in UTC, and the local-time accessors convert on every read and
             ' write.
             CheckOutDate = value.ToUniversalTime

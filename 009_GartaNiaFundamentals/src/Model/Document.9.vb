@@ -151,11 +151,11 @@ Namespace Model
                 provider.Document.UpdateAllMarkedInLIst(documentIds)
             End If
         End Sub
-        Public Sub CustomDataObjectSave()
+        Public Sub CustomDataObjectSave() Implements Interfaces.Designer.ICustomData.CustomDataObjectSave
 
             Save(False, False, False, False, False, False, True, True)
         End Sub
-        Public Sub CustomDataObjectSaveByUserId(ByVal userId As Integer)
+        Public Sub CustomDataObjectSaveByUserId(ByVal userId As Integer) Implements Interfaces.Designer.ICustomData.CustomDataObjectSaveByUserId
 
             ' Same flags as CustomDataObjectSave, plus parts not copied to the parent file and the
             ' save made for the given user id.

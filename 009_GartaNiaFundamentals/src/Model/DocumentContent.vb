@@ -68,7 +68,7 @@ Namespace Model
                 If loadedLength = 0 Then
                     Return Label.GetLabel("@general_loading")
                 Else
-                    Return String.Format(CONST_PercentAndBytesPattern, Label.GetLabel("@general_loading"), Convert.ToInt64(loadedLength / Me.Size * 100), loadedLength.FileSizeToString, Label.GetLabel("@dnwe_of").ToLower, Me.Size.FileSizeToString())
+                    Return String.Format(CONST_PercentAndBytesPattern, Label.GetLabel("@general_loading"), System.Convert.ToInt64(loadedLength / Me.Size * 100), loadedLength.FileSizeToString, Label.GetLabel("@dnwe_of").ToLower, Me.Size.FileSizeToString())
                 End If
             End Get
         End Property

@@ -336,7 +336,7 @@ Namespace Model
 
 #Region "Methods"
 
-		Public Shared Function GetFileType([extension] As String) As FileType
+		Public Shared Function GetFileType([extension] As String) As Enums.FileType
 			' The trimmed value is used only for this check, and the lookups below use the
 			' untrimmed string. So " .doc" matches nothing and returns Unknown. Callers must pass
 			' an extension without padding and with its leading dot.

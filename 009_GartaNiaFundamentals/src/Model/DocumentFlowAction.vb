@@ -406,7 +406,7 @@ Public Class DocumentFlowAction
         ' The attribute is left out when there is no icon; FromXml checks for it and then leaves
         ' both icon and image unset.
         If ResponseIcon IsNot Nothing Then
-            SetAttribute(currentElement, "responseIcon", Convert.ToBase64String(ResponseIcon))
+            SetAttribute(currentElement, "responseIcon", System.Convert.ToBase64String(ResponseIcon))
         End If
 
         SetAttribute(currentElement, "responseInterpretation", CInt(ResponseInterpretation))
@@ -449,7 +449,7 @@ Public Class DocumentFlowAction
         If currentElement.HasAttribute("responseIcon") Then
             ' Goes through the ResponseIcon property, so ResponseImage is rebuilt from the decoded
             ' bytes.
-            result.ResponseIcon = Convert.FromBase64String(SerializableObject.GetString(currentElement, "responseIcon"))
+            result.ResponseIcon = System.Convert.FromBase64String(SerializableObject.GetString(currentElement, "responseIcon"))
         End If
 
         result.ResponseInterpretation = CType(SerializableObject.GetInteger(currentElement, "responseInterpretation"), Enums.DocumentFlowResponseType)

@@ -118,7 +118,7 @@ Namespace Model
             ' The attribute is written only when an icon exists. FromXml then leaves Icon as
             ' Nothing, so a missing icon stays missing after a round trip.
             If Icon IsNot Nothing Then
-                SetAttribute(el, "icon", Convert.ToBase64String(Icon))
+                SetAttribute(el, "icon", System.Convert.ToBase64String(Icon))
             End If
             Return el
         End Function
@@ -138,7 +138,7 @@ Namespace Model
                 .Text = SerializableObject.GetString(currentElement, "text")
                 .Interpretation = CType(SerializableObject.GetInteger(currentElement, "interpretation"), Global.GartaNia.Fundamentals.Enums.DocumentFlowResponseType)
                 If currentElement.HasAttribute("icon") Then
-                    .Icon = Convert.FromBase64String(SerializableObject.GetString(currentElement, "icon"))
+                    .Icon = System.Convert.FromBase64String(SerializableObject.GetString(currentElement, "icon"))
                 End If
             End With
             Return responseType

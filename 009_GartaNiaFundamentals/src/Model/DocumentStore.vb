@@ -195,7 +195,7 @@ Namespace Model
 							Dim numberSeriesId As Integer = CInt(Settings.AllSettings(Setting.SettingEnum.CaseHandlingLastNumberSeriesId).Value(Setting.TypeSetting.UserSetting, False))
 							_NumberSeries = Model.NumberSeries.LoadById(Provider, numberSeriesId)
 						End If
-					ElseIf _Document.Type = DocumentType.Template Then
+					ElseIf _Document.Type = Enums.DocumentType.Template Then
 						If _NumberSeries Is Nothing Then
 							_NumberSeries = Model.NumberSeries.GetTemplateNumberSeries(Provider)
 						End If
@@ -205,7 +205,7 @@ Namespace Model
 					Else
 						If Not importToMailList Then 'Import to Mail List dont need number series
 							If _NumberSeries Is Nothing Then
-								If _Document.Type = DocumentType.Template Then
+								If _Document.Type = Enums.DocumentType.Template Then
 									_NumberSeries = Model.NumberSeries.GetTemplateNumberSeries(Provider)
 								ElseIf _Document IsNot Nothing AndAlso _Document.FileId > 0 Then
 									' File exists. Therefore we get a number series based on file type. 
@@ -254,7 +254,7 @@ Namespace Model
 			Get
 				If _Naming Is Nothing Then
 					If _Document Is Nothing Then _Document = Model.Document.LoadById(Provider, documentId, False, False, False, False, False, False, False)
-					If _Document.Type = DocumentType.Template Then
+					If _Document.Type = Enums.DocumentType.Template Then
 						If _NumberSeries Is Nothing Then
 							_NumberSeries = Model.NumberSeries.GetTemplateNumberSeries(Provider)
 						End If
@@ -263,7 +263,7 @@ Namespace Model
 						End If
 					Else
 						If _NumberSeries Is Nothing Then
-							If _Document.Type = DocumentType.Template Then
+							If _Document.Type = Enums.DocumentType.Template Then
 								_NumberSeries = Model.NumberSeries.GetTemplateNumberSeries(Provider)
 							ElseIf _Document IsNot Nothing AndAlso _Document.FileId > 0 Then
 								' File exists. Therefore we get a number series based on file type. 

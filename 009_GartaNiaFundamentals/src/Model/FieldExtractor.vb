@@ -293,13 +293,13 @@ Namespace Model
                     Me.File = CType(Me.ICustomDataObject, File)
 
                 Case TableId.Person, TableId.Company, TableId.Contact
-                    Me.Contact = CType(Me.ICustomDataObject, Contact)
+                    Me.Contact = CType(Me.ICustomDataObject, GartaNia.Fundamentals.Model.AddressBook.Contact)
 
                 Case TableId.Task
                     Me.Task = CType(Me.ICustomDataObject, TaskNotification)
 
                 Case TableId.WFForm
-                    Me.WFForm = CType(Me.ICustomDataObject, FormData)
+                    Me.WFForm = CType(Me.ICustomDataObject, GartaNia.Fundamentals.Model.WFForm.FormData)
 
                 Case TableId.Note
                 Case TableId.TrashItem
@@ -502,7 +502,7 @@ Namespace Model
                     ' Contacts cover everything from StartCompany to EndPerson. Every value
                     ' numbered between those two markers is visited, whichever band it belongs to.
                     gartaniaBuiltInFields = GartaniaBuiltInField.EndPerson
-                    Contact = CType(Me.ICustomDataObject, Contact)
+                    Contact = CType(Me.ICustomDataObject, GartaNia.Fundamentals.Model.AddressBook.Contact)
                     If TypeOf Contact Is Person Then
                         Dim person = CType(Contact, Person)
                         If (person.PrimaryCompanyId > 0) Then
@@ -520,7 +520,7 @@ Namespace Model
                 Case TableId.WFForm
                     startIndex = GartaniaBuiltInField.StartWfForm
                     gartaniaBuiltInFields = GartaniaBuiltInField.EndWfForm
-                    WFForm = CType(Me.ICustomDataObject, FormData)
+                    WFForm = CType(Me.ICustomDataObject, GartaNia.Fundamentals.Model.WFForm.FormData)
                     ParentRecordId = WFForm.FileId
                     ParentTableId = Enums.TableId.File
                 Case TableId.Note
@@ -918,7 +918,7 @@ Namespace Model
             If Not String.IsNullOrEmpty(fieldValue) Then
                 If fieldValue.Split(" "c).Count > 0 AndAlso Integer.TryParse(fieldValue.Split(" "c)(0), pickerCustomerId) Then
                     If fieldType = BaseFieldType.Contact Then
-                        Dim contact As Contact = Nothing
+                        Dim contact As GartaNia.Fundamentals.Model.AddressBook.Contact = Nothing
 
                         contact = Contact.LoadById(Provider, pickerCustomerId, False, False)
                         If Not contact Is Nothing Then

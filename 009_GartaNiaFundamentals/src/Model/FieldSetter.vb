@@ -57,7 +57,7 @@ Namespace Model
             If CBool(flist IsNot Nothing And flist.Count > 0) Then
                 f1 = flist(0)
                 For i As Integer = 0 To f1.Values.Count - 1
-                    If f1.Values(i).cpe = Convert.ToInt32(fieldValues.FieldValue) Then
+                    If f1.Values(i).cpe = System.Convert.ToInt32(fieldValues.FieldValue) Then
                         selectedText = f1.Values(i).Text
                         Exit For
                     End If

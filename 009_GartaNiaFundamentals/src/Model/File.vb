@@ -399,7 +399,7 @@ Namespace Model
         ''' Always asks Parts to load, so the first read on a saved file whose parts were not loaded
         ''' goes to the provider.
         ''' </summary>
-        Public Property PartList As GartaNiaObjectList(Of Part.Part)
+        Public Property PartList As GartaNiaObjectList(Of Part.Part) Implements Interfaces.IObjectWithParts.PartList
             Get
                 Return Parts(True)
             End Get
@@ -685,7 +685,7 @@ Namespace Model
             End Get
         End Property
 
-        Public Property ApplicationName As String
+        Public Property ApplicationName As String Implements Interfaces.IAddigionalLogArgumentsSupport.ApplicationName
             Get
                 Return _ApplicationName
             End Get
@@ -694,7 +694,7 @@ Namespace Model
             End Set
         End Property
 
-        Public Property SourceId As Integer = 0
+        Public Property SourceId As Integer = 0 Implements Interfaces.IAddigionalLogArgumentsSupport.SourceId
 
 
         Public Property IsOffline As Boolean Implements Interfaces.IObjectWithOffline.IsOffline
@@ -1988,7 +1988,7 @@ Namespace Model
         Public Function GetPrimaryKey() As Integer Implements Interfaces.Designer.IEditableObject.GetPrimaryKey
             Return _Id
         End Function
-        Public Function ObjectIsCreated() As Boolean
+        Public Function ObjectIsCreated() As Boolean Implements Interfaces.Designer.IEditableObject.ObjectIsCreated
             Return _Id <> 0
         End Function
         Public Function GetParts(ByVal fieldName As String) As GartaNiaObjectList(Of Part.Part)
@@ -2017,7 +2017,7 @@ Namespace Model
         ''' </summary>
         ''' <param name="parts"></param>
         ''' <remarks></remarks>
-        Public Sub SaveParts(parts As GartaNiaObjectList(Of Part.Part))
+        Public Sub SaveParts(parts As GartaNiaObjectList(Of Part.Part)) Implements Interfaces.IObjectWithParts.SaveParts
             ' PartList first loads the stored parts if needed and is then emptied, so the given
             ' list replaces all parts. The save passes discardAnotherUserChanges True and saves
             ' parts only, not taxonomy or keywords.
@@ -2110,7 +2110,7 @@ Namespace Model
 
         ''' <returns></returns>
         ''' <remarks></remarks>
-        Public Overloads Shared Function GetPathToZIP(provider As Provider, nodeId As Integer, nodeType As Enums.NodeType, Optional ByVal includeEmptyFolders As Boolean = False) As GeneralZIP.ZipNode
+        Public Overloads Shared Function GetPathToZIP(provider As Provider, nodeId As Integer, nodeType As Enums.NodeType, Optional ByVal includeEmptyFolders As Boolean = False) As GartaNia.Fundamentals.Model.GeneralZIP.ZipNode
             If provider Is Nothing Then
                 Throw New ArgumentNullException("provider")
             Else
@@ -3274,14 +3274,14 @@ Namespace Model
                     ' Decimal values therefore use that culture's separator, for example 2.5
                     ' becomes "2,5" under a comma culture.
                     If ctrl.FieldType = Enums.Designer.BaseFieldType.Currency Then
-                        AddControlValue(customDataWriter, DirectCast(ctrl, Designer.[Double]).BaseFieldAlias.ToLower, Convert.ToString(DirectCast(ctrl, Designer.[Double]).DefaultValue), extraCustomData)
+                        AddControlValue(customDataWriter, DirectCast(ctrl, Designer.[Double]).BaseFieldAlias.ToLower, System.Convert.ToString(DirectCast(ctrl, Designer.[Double]).DefaultValue), extraCustomData)
 
                     ElseIf ctrl.FieldType = Enums.Designer.BaseFieldType.Number Then
-                        AddControlValue(customDataWriter, DirectCast(ctrl, Designer.[Integer]).BaseFieldAlias.ToLower, Convert.ToString(DirectCast(ctrl, Designer.[Integer]).DefaultValue), extraCustomData)
+                        AddControlValue(customDataWriter, DirectCast(ctrl, Designer.[Integer]).BaseFieldAlias.ToLower, System.Convert.ToString(DirectCast(ctrl, Designer.[Integer]).DefaultValue), extraCustomData)
                     ElseIf ctrl.FieldType = Enums.Designer.BaseFieldType.MultiLineText Then
-                        AddControlValue(customDataWriter, DirectCast(ctrl, MultiLineText).BaseFieldAlias.ToLower, Convert.ToString(DirectCast(ctrl, MultiLineText).DefaultValue), extraCustomData)
+                        AddControlValue(customDataWriter, DirectCast(ctrl, MultiLineText).BaseFieldAlias.ToLower, System.Convert.ToString(DirectCast(ctrl, MultiLineText).DefaultValue), extraCustomData)
                     ElseIf ctrl.FieldType = Enums.Designer.BaseFieldType.Str Then
-                        AddControlValue(customDataWriter, DirectCast(ctrl, Textbox).BaseFieldAlias.ToLower, Convert.ToString(DirectCast(ctrl, Textbox).DefaultValue), extraCustomData)
+                        AddControlValue(customDataWriter, DirectCast(ctrl, Textbox).BaseFieldAlias.ToLower, System.Convert.ToString(DirectCast(ctrl, Textbox).DefaultValue), extraCustomData)
                     ElseIf ctrl.FieldType = Enums.Designer.BaseFieldType.CheckBox Then
                         ' Only defaults 1 and 0 write a value, as "-1" and "0". Any other default
                         ' leaves the field out of the custom data.
@@ -3293,7 +3293,7 @@ Namespace Model
 
                         End If
                     ElseIf ctrl.FieldType = Enums.Designer.BaseFieldType.RadioButtonList Then
-                        AddControlValue(customDataWriter, DirectCast(ctrl, RadioButtonList).BaseFieldAlias.ToLower, Convert.ToString(DirectCast(ctrl, RadioButtonList).DefaultValue), extraCustomData)
+                        AddControlValue(customDataWriter, DirectCast(ctrl, RadioButtonList).BaseFieldAlias.ToLower, System.Convert.ToString(DirectCast(ctrl, RadioButtonList).DefaultValue), extraCustomData)
                     ElseIf ctrl.FieldType = Enums.Designer.BaseFieldType.ItemSelector Then
                         Dim listIds As String = String.Empty
                         ' Ids are joined with single spaces, so defaults 3 and 7 give "3 7". No
@@ -3312,10 +3312,10 @@ Namespace Model
                         ' current culture.
                         Dim dtpDate As DateTime = DateTimePicker.GetDateTime(DirectCast(ctrl, DateTimePicker).DefaultValueType, DirectCast(ctrl, DateTimePicker).DefaultValue, DateTime.FromOADate(3))
                         If dtpDate <> DateTime.FromOADate(3) Then
-                            AddControlValue(customDataWriter, DirectCast(ctrl, DateTimePicker).BaseFieldAlias.ToLower, Convert.ToString(dtpDate.ToOADate()), extraCustomData)
+                            AddControlValue(customDataWriter, DirectCast(ctrl, DateTimePicker).BaseFieldAlias.ToLower, System.Convert.ToString(dtpDate.ToOADate()), extraCustomData)
                         End If
                     ElseIf ctrl.FieldType = Enums.Designer.BaseFieldType.ComboBox Then
-                        AddControlValue(customDataWriter, DirectCast(ctrl, ComboBox).BaseFieldAlias.ToLower, Convert.ToString(DirectCast(ctrl, ComboBox).DefaultValue), extraCustomData)
+                        AddControlValue(customDataWriter, DirectCast(ctrl, ComboBox).BaseFieldAlias.ToLower, System.Convert.ToString(DirectCast(ctrl, ComboBox).DefaultValue), extraCustomData)
                     End If
 
 

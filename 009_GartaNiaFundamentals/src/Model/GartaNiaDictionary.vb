@@ -232,7 +232,7 @@ Namespace Model
                     ' Nothing is written as an empty string. An empty array is also written as
                     ' empty, so it reads back as Nothing. Example: bytes 1, 2, 3 give "AQID".
                     If bytes IsNot Nothing Then
-                        TValueString = Convert.ToBase64String(bytes)
+                        TValueString = System.Convert.ToBase64String(bytes)
                     End If
 
                     xElement.Attributes.Append(xElement.OwnerDocument.CreateAttribute("TValue")).Value = TValueString
@@ -420,7 +420,7 @@ Namespace Model
                         ' An empty or missing TValue gives a Nothing entry, not an empty array,
                         ' mirroring how ToXmlNew writes Nothing.
                         If Not String.IsNullOrEmpty(TValueString) Then
-                            TValueObj = Convert.FromBase64String(TValueString)
+                            TValueObj = System.Convert.FromBase64String(TValueString)
                         End If
                         collection.Add(TKeyObj, CType(CObj(TValueObj), TValue))
                     End If

@@ -267,8 +267,8 @@ Namespace Model
                 customData = DirectCast(Me, Model.AddressBook.Person).CustomData
             ElseIf TypeOf Me Is Model.Users.User Then
                 customData = DirectCast(Me, Model.Users.User).CustomData
-            ElseIf TypeOf Me Is FormData Then
-                customData = DirectCast(Me, FormData).CustomData
+            ElseIf TypeOf Me Is GartaNia.Fundamentals.Model.WFForm.FormData Then
+                customData = DirectCast(Me, GartaNia.Fundamentals.Model.WFForm.FormData).CustomData
             End If
 
             If Not String.IsNullOrEmpty(customData) AndAlso fieldName IsNot Nothing Then
@@ -510,10 +510,10 @@ Namespace Model
                 Return CType(Me, Model.File).CustomData
             ElseIf TypeOf Me Is Notification.Notification Then
                 Return CType(Me, Notification.Notification).CustomData
-            ElseIf TypeOf Me Is Contact Then
-                Return CType(Me, Contact).CustomData
-            ElseIf TypeOf Me Is FormData Then
-                Return CType(Me, FormData).CustomData
+            ElseIf TypeOf Me Is GartaNia.Fundamentals.Model.AddressBook.Contact Then
+                Return CType(Me, GartaNia.Fundamentals.Model.AddressBook.Contact).CustomData
+            ElseIf TypeOf Me Is GartaNia.Fundamentals.Model.WFForm.FormData Then
+                Return CType(Me, GartaNia.Fundamentals.Model.WFForm.FormData).CustomData
             ElseIf TypeOf Me Is Model.Users.User Then
                 Return CType(Me, Model.Users.User).CustomData
             End If
@@ -531,13 +531,13 @@ Namespace Model
                 Case TableId.File
                     Return Model.File.LoadById(provider, recordId, False, False, True, True, False, True)
                 Case TableId.Form
-                    Return FormData.LoadById(provider, recordId, True)
+                    Return GartaNia.Fundamentals.Model.WFForm.FormData.LoadById(provider, recordId, True)
                 Case TableId.User
                     Return User.LoadById(provider, recordId, False, True)
                 Case TableId.Notification
                     Return Notification.Notification.LoadById(provider, recordId, True, False, False)
                 Case TableId.Person, TableId.Company, TableId.Contact
-                    Return Contact.LoadById(provider, recordId, True, True)
+                    Return GartaNia.Fundamentals.Model.AddressBook.Contact.LoadById(provider, recordId, True, True)
                 Case Else
                     Throw New Exception("Worng tableId parameter for LoadICustomDataObjectById")
             End Select
@@ -551,13 +551,13 @@ Namespace Model
         Public Shared Function LoadGartaniaObjectById(ByVal provider As Provider, ByVal recordId As Integer, ByVal tableId As TableId) As GartaNiaObject
             Select Case tableId
                 Case TableId.Person, TableId.Company, TableId.Contact
-                    Return Contact.LoadById(provider, recordId, False, False)
+                    Return GartaNia.Fundamentals.Model.AddressBook.Contact.LoadById(provider, recordId, False, False)
                 Case TableId.File
                     Return Model.File.LoadById(provider, recordId, True, False, True, True, False, False)
                 Case TableId.FileFolder
                     Return FileFolder.LoadById(provider, recordId, False)
                 Case TableId.Form
-                    Return FormData.LoadById(provider, recordId, True)
+                    Return GartaNia.Fundamentals.Model.WFForm.FormData.LoadById(provider, recordId, True)
                 Case TableId.FormFolder
                     Return FormFolder.LoadById(provider, recordId)
                 Case TableId.Notification
@@ -760,8 +760,8 @@ Namespace Model
                 Return CType(Me, FileFolder).Name
             ElseIf TypeOf Me Is Document Then
                 Return CType(Me, Document).Title
-            ElseIf TypeOf Me Is FormData Then
-                Return CType(Me, FormData).Name
+            ElseIf TypeOf Me Is GartaNia.Fundamentals.Model.WFForm.FormData Then
+                Return CType(Me, GartaNia.Fundamentals.Model.WFForm.FormData).Name
             ElseIf TypeOf Me Is FormFolder Then
                 Return CType(Me, FormFolder).Name
             ElseIf TypeOf Me Is FileStatus Then
@@ -796,12 +796,12 @@ Namespace Model
                 Return CType(Me, FileFolder).Id
             ElseIf TypeOf Me Is Document Then
                 Return CType(Me, Document).Id
-            ElseIf TypeOf Me Is FormData Then
-                Return CType(Me, FormData).FormDataId
+            ElseIf TypeOf Me Is GartaNia.Fundamentals.Model.WFForm.FormData Then
+                Return CType(Me, GartaNia.Fundamentals.Model.WFForm.FormData).FormDataId
             ElseIf TypeOf Me Is FormFolder Then
                 Return CType(Me, FormFolder).FormFolderId
-            ElseIf TypeOf Me Is Contact Then
-                Return CType(Me, Contact).ContactId
+            ElseIf TypeOf Me Is GartaNia.Fundamentals.Model.AddressBook.Contact Then
+                Return CType(Me, GartaNia.Fundamentals.Model.AddressBook.Contact).ContactId
             ElseIf TypeOf Me Is User Then
                 Return CType(Me, User).UserId
             ElseIf TypeOf Me Is FileStatus Then
@@ -872,7 +872,7 @@ Namespace Model
                 Return TableId.Company
             ElseIf TypeOf Me Is Person Then
                 Return TableId.Person
-            ElseIf TypeOf Me Is Contact Then
+            ElseIf TypeOf Me Is GartaNia.Fundamentals.Model.AddressBook.Contact Then
                 Return TableId.Contact
             ElseIf TypeOf Me Is ContactType Then
                 Return TableId.ContactType
@@ -1173,7 +1173,7 @@ Namespace Model
             End If
         End Function
 
-        'Returns string in format <Short DateTime> for the date specified. 
+        'Returns string in format <Short System.DateTime> for the date specified. 
         'If date is empty returns empty string
         Protected Function GetShortDateTimeString(ByVal dateTime As Nullable(Of Date)) As String
             If (Not IsDateFilled(dateTime)) Then

@@ -110,7 +110,7 @@ Namespace Model
             ElseIf itemType Is GetType(Guid) Then
                 Return CType(CObj(New Guid(element.InnerText)), T)
             ElseIf itemType.IsPrimitive OrElse itemType Is GetType(Decimal) Then
-                Return CType(Convert.ChangeType(element.InnerText, itemType, Globalization.CultureInfo.InvariantCulture), T)
+                Return CType(System.Convert.ChangeType(element.InnerText, itemType, Globalization.CultureInfo.InvariantCulture), T)
             End If
             Dim method As MethodInfo = itemType.GetMethod("FromXml", BindingFlags.Public Or BindingFlags.Static Or BindingFlags.FlattenHierarchy, Nothing, New Type() {GetType(XmlElement)}, Nothing)
             If method Is Nothing Then
@@ -185,6 +185,81 @@ Namespace Model
             Dim doc As New XmlDocument
             doc.LoadXml(xmlString)
             Return FromXml(providerBase, doc.DocumentElement)
+        End Function
+
+#End Region
+
+#Region " Sorting "
+
+        ''' <summary>
+        ''' The sort setting the list was loaded with; kept for the callers that show the list.
+        ''' </summary>
+        Public Property SortingType As Setting.SettingDropDownItemNew
+
+        ''' <summary>
+        ''' Sorts the items by the value of their property propertyName (texts ignoring case, in
+        ''' the current culture). Items without the property keep their relative order.
+        ''' </summary>
+        Public Overloads Sub Sort(ByVal propertyName As String, ByVal direction As System.ComponentModel.ListSortDirection)
+            Dim keys As New List(Of KeyValuePair(Of String, Boolean)) From {New KeyValuePair(Of String, Boolean)(propertyName, direction = System.ComponentModel.ListSortDirection.Descending)}
+            SortByKeys(keys, Globalization.CultureInfo.CurrentCulture)
+        End Sub
+
+        ''' <summary>
+        ''' Sorts the items by the explorer columns that take part in sorting (Sorting is Asc or
+        ''' Desc), in the columns' SortOrder; each column sorts by the item property of the column's
+        ''' name. Texts compare in the given culture (the current culture when empty), ignoring case
+        ''' unless caseSensitive.
+        ''' </summary>
+        Public Overloads Sub Sort(ByVal columns As IEnumerable(Of Explorers.ExplorerColumnDescriptor), ByVal caseSensitive As Boolean, ByVal cultureName As String)
+            If columns Is Nothing Then Return
+            Dim keys As New List(Of KeyValuePair(Of String, Boolean))
+            For Each column As Explorers.ExplorerColumnDescriptor In columns.Where(Function(c) c IsNot Nothing AndAlso c.Sorting <> Enums.SortMode.NotUse).OrderBy(Function(c) c.SortOrder)
+                keys.Add(New KeyValuePair(Of String, Boolean)(column.Name, column.Sorting = Enums.SortMode.Desc))
+            Next
+            Dim culture As Globalization.CultureInfo = Globalization.CultureInfo.CurrentCulture
+            If Not String.IsNullOrEmpty(cultureName) Then culture = New Globalization.CultureInfo(cultureName)
+            SortByKeys(keys, culture, caseSensitive)
+        End Sub
+
+        Private Sub SortByKeys(ByVal keys As List(Of KeyValuePair(Of String, Boolean)), ByVal culture As Globalization.CultureInfo, Optional ByVal caseSensitive As Boolean = False)
+            If keys.Count = 0 OrElse Me.Count < 2 Then Return
+            Dim options As Globalization.CompareOptions = If(caseSensitive, Globalization.CompareOptions.None, Globalization.CompareOptions.IgnoreCase)
+            Dim indexed As New List(Of KeyValuePair(Of Integer, T))
+            For i As Integer = 0 To Me.Count - 1
+                indexed.Add(New KeyValuePair(Of Integer, T)(i, Me(i)))
+            Next
+            indexed.Sort(Function(a, b)
+                             For Each key As KeyValuePair(Of String, Boolean) In keys
+                                 Dim result As Integer = CompareValues(PropertyValue(a.Value, key.Key), PropertyValue(b.Value, key.Key), culture, options)
+                                 If result <> 0 Then Return If(key.Value, -result, result)
+                             Next
+                             Return a.Key.CompareTo(b.Key)
+                         End Function)
+            Me.Clear()
+            For Each item As KeyValuePair(Of Integer, T) In indexed
+                Me.Add(item.Value)
+            Next
+        End Sub
+
+        Private Shared Function PropertyValue(ByVal item As T, ByVal propertyName As String) As Object
+            Dim obj As Object = item
+            If obj Is Nothing OrElse String.IsNullOrEmpty(propertyName) Then Return Nothing
+            Dim prop As PropertyInfo = obj.GetType().GetProperty(propertyName, BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.IgnoreCase)
+            If prop Is Nothing OrElse prop.GetIndexParameters().Length > 0 Then Return Nothing
+            Return prop.GetValue(obj, Nothing)
+        End Function
+
+        Private Shared Function CompareValues(ByVal a As Object, ByVal b As Object, ByVal culture As Globalization.CultureInfo, ByVal options As Globalization.CompareOptions) As Integer
+            If a Is Nothing AndAlso b Is Nothing Then Return 0
+            If a Is Nothing Then Return -1
+            If b Is Nothing Then Return 1
+            If TypeOf a Is String OrElse TypeOf b Is String Then
+                Return culture.CompareInfo.Compare(a.ToString(), b.ToString(), options)
+            End If
+            Dim comparable As IComparable = TryCast(a, IComparable)
+            If comparable IsNot Nothing AndAlso a.GetType() Is b.GetType() Then Return comparable.CompareTo(b)
+            Return culture.CompareInfo.Compare(a.ToString(), b.ToString(), options)
         End Function
 
 #End Region

@@ -442,7 +442,7 @@ Namespace Model
                 If String.IsNullOrEmpty(nameOfMethod) Then nameOfMethod = String.Empty
 
                 Dim milliseconds As Long = 0
-                Dim sb As New Text.StringBuilder
+                Dim sb As New System.Text.StringBuilder
                 ' The unit of the return value depends on elapsed time. Up to 5 days it is
                 ' milliseconds; beyond that it is whole days, so 6.4 days returns 6. Math.Round
                 ' uses banker's rounding, so 1234.5 ms gives 1234. A start time in the future
@@ -557,7 +557,7 @@ Namespace Model
                     Return
                 End If
                 'compose
-                Dim sb As New Text.StringBuilder
+                Dim sb As New System.Text.StringBuilder
                 If Not String.IsNullOrEmpty(sQLCommand.CommandText) Then
                     sb.AppendLine(String.Format("sQLCommand.CommandText: {0}", sQLCommand.CommandText))
                 End If

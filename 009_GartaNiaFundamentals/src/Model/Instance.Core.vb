@@ -71,7 +71,7 @@ Namespace Model
       If (String.IsNullOrEmpty(encryptedString)) Then
         Return Nothing
       End If
-      Dim bytesFromBase64CharArray() As Byte = Convert.FromBase64CharArray(encryptedString.ToCharArray, 0, encryptedString.Length)
+      Dim bytesFromBase64CharArray() As Byte = System.Convert.FromBase64CharArray(encryptedString.ToCharArray, 0, encryptedString.Length)
       Return System.Text.Encoding.Default.GetString(bytesFromBase64CharArray)
     End Function
 

@@ -65,5 +65,43 @@ Namespace Model
             Return FromXml(provider, currentElement)
         End Function
 
+        Public Shared Function LoadByType(ByVal provider As Provider, type As Model.NumberSeries.NumberSeriesType) As GartaNiaObjectList(Of Model.NumberSeries)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.NumberSeries.LoadByType(type)
+        End Function
+
+        Public Shared Function LoadById(ByVal provider As Provider, numberSeriesId As Integer) As Model.NumberSeries
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.NumberSeries.LoadById(numberSeriesId)
+        End Function
+
+        Public Shared Function Save(ByVal provider As Provider, numberSeries As Model.NumberSeries) As Integer
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.NumberSeries.Save(numberSeries)
+        End Function
+
+        Public Function Save() As Integer
+            Return Provider.NumberSeries.Save(Me)
+        End Function
+
+        Public Shared Sub Delete(ByVal provider As Provider, numberSeriesId As Integer)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            provider.NumberSeries.Delete(numberSeriesId)
+        End Sub
+
+        Public Shared Function CheckName(ByVal provider As Provider, numberSeriesId As Integer, displayName As String) As Boolean
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.NumberSeries.CheckName(numberSeriesId, displayName)
+        End Function
+
+        Public Shared Function CheckNameEquation(ByVal provider As Provider, numberSeriesId As Integer, equation As String) As Boolean
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.NumberSeries.CheckNameEquation(numberSeriesId, equation)
+        End Function
+
+        Public Shared Function IsUse(ByVal provider As Provider, numberSeriesId As Integer) As Boolean
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.NumberSeries.IsUse(numberSeriesId)
+        End Function
     End Class
 End Namespace

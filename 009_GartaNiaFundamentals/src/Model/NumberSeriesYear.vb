@@ -56,5 +56,19 @@ Namespace Model
             Return FromXml(provider, currentElement)
         End Function
 
+        Public Shared Function LoadByNumberSeries(ByVal provider As Provider, numberSeriesId As Integer) As GartaNiaObjectList(Of Model.NumberSeriesYear)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.NumberSeriesYear.LoadByNumberSeries(numberSeriesId)
+        End Function
+
+        Public Shared Function LoadByNumberSeriesAndYear(ByVal provider As Provider, numberSeriesId As Integer, year As Integer) As Model.NumberSeriesYear
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.NumberSeriesYear.LoadByNumberSeriesAndYear(numberSeriesId, year)
+        End Function
+
+        Public Shared Sub IncrementNextNumber(ByVal provider As Provider, numberSeriesId As Integer, year As Integer)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            provider.NumberSeriesYear.IncrementNextNumber(numberSeriesId, year)
+        End Sub
     End Class
 End Namespace

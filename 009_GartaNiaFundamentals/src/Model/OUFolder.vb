@@ -15,7 +15,7 @@ Public Class OUFolder
 
 #Region " INTERFACE IGartaNiaObject "
 
-    Public Property Created As Date Implements IGartaNiaObject.Created
+    Public Property Created As Date
     ''' <summary>
     ''' Local-time view of Created, which holds UTC. Setting it converts back, so Created stays in
     ''' UTC.
@@ -28,14 +28,14 @@ Public Class OUFolder
             Me.Created = value.ToUniversalTime
         End Set
     End Property
-    Public Property CreatedBy As Integer Implements IGartaNiaObject.CreatedBy
+    Public Property CreatedBy As Integer
     ''' <summary>
     ''' Length limits are declared here and not enforced by this class.
     ''' </summary>
     Public Const CreatedBy_NameMaxLength As Integer = 50
-    Public Property CreatedBy_Name As String Implements IGartaNiaObject.CreatedBy_Name
+    Public Property CreatedBy_Name As String
     Public Property CreatedBy_DisplayName As String
-    Public Property Guid As String Implements IGartaNiaObject.Guid
+    Public Property Guid As String
 
 #End Region
 
@@ -156,7 +156,7 @@ Public Class OUFolder
 
 #Region " INTERFACE IGartaNiaObject "
 
-    Public Overrides Sub Reload() Implements IGartaNiaObject.Reload
+    Public Overrides Sub Reload()
     End Sub
 
 #Region " INTERFACE IEditableObject "
@@ -336,14 +336,14 @@ Public Class OUFolder
         Return objectData
     End Function
 
-    Public Function GetPrimaryKey() As Integer Implements IGartaNiaObject.GetPrimaryKey
+    Public Function GetPrimaryKey() As Integer Implements IEditableObject.GetPrimaryKey
         Return Me._OUFolderId
     End Function
 
     ''' <summary>
     ''' Always the opposite of IsNewObject.
     ''' </summary>
-    Public Function ObjectIsCreated() As Boolean Implements IGartaNiaObject.ObjectIsCreated
+    Public Function ObjectIsCreated() As Boolean Implements IEditableObject.ObjectIsCreated
         Return Me._OUFolderId <> 0
     End Function
 

@@ -20,6 +20,8 @@ Namespace Model
         Public Property Id As Integer
         Public Property ParentId As Integer
         Public Property Name As String
+        Public Property Type As NodeType
+        Public Property ParentType As NodeType
 
         Public Shared Function Create(ByVal provider As Provider) As PathElement
             If provider Is Nothing Then Throw New ArgumentNullException("provider")
@@ -31,6 +33,8 @@ Namespace Model
             SetAttribute(element, "id", Id)
             SetAttribute(element, "parentId", ParentId)
             SetAttribute(element, "name", Name)
+            SetAttribute(element, "type", CInt(Type))
+            SetAttribute(element, "parentType", CInt(ParentType))
             Return element
         End Function
 
@@ -40,6 +44,8 @@ Namespace Model
             result.Id = GetInteger(currentElement, "id")
             result.ParentId = GetInteger(currentElement, "parentId")
             result.Name = GetString(currentElement, "name")
+            result.Type = CType(GetInteger(currentElement, "type"), NodeType)
+            result.ParentType = CType(GetInteger(currentElement, "parentType"), NodeType)
             Return result
         End Function
 
@@ -53,5 +59,29 @@ Namespace Model
             Return FromXml(provider, currentElement)
         End Function
 
+
+        ''' <summary>
+        ''' The path of the node as its element names, each followed by a backslash ("A\B\").
+        ''' formatFileNames formats the names of organisation nodes as file names where the storage
+        ''' supports it; withoutLastElement leaves out the node itself.
+        ''' </summary>
+        Public Shared Function GetPathString(ByVal provider As Provider, ByVal id As Integer, ByVal nodeType As NodeType, ByVal formatFileNames As Boolean, ByVal withoutLastElement As Boolean) As String
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Dim list As GartaNiaObjectList(Of PathElement)
+            Dim databasePathElement As Providers.Database.PathElement = TryCast(provider.PathElement, Providers.Database.PathElement)
+            If databasePathElement IsNot Nothing Then
+                list = databasePathElement.GetPath(nodeType, id, formatFileNames)
+            Else
+                list = provider.PathElement.GetPath(nodeType, id)
+            End If
+            Dim result As New System.Text.StringBuilder
+            If list Is Nothing Then Return String.Empty
+            Dim count As Integer = list.Count
+            If withoutLastElement AndAlso count > 0 Then count -= 1
+            For i As Integer = 0 To count - 1
+                result.Append(list(i).Name).Append("\")
+            Next
+            Return result.ToString()
+        End Function
     End Class
 End Namespace

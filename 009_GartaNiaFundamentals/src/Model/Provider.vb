@@ -636,7 +636,7 @@ Namespace Model
 		''' Gets the property provider
 		''' </summary>
 		''' <value>The property provider</value>
-		Public MustOverride ReadOnly Property [Property] As MicrosoftOfficeProperty.Property
+		Public MustOverride ReadOnly Property [Property] As Providers.MicrosoftOfficeProperty.Property
 
 		''' <summary>
 		''' Gets the property-profile provider

@@ -630,7 +630,7 @@ Namespace Model
         Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As XmlElement) As Search
 
             Dim SearchPreferencesList As XmlNodeList = currentElement.GetElementsByTagName(GetType(SearchUserPreferences).Name)
-            Dim UserPreferences As UserPreferences
+            Dim UserPreferences As GartaNia.Fundamentals.Model.Preferences.UserPreferences
 
             If SearchPreferencesList.Count > 0 Then
 

@@ -331,7 +331,7 @@ Public Class SearchCriteria
                     TryCast(currentElement.SelectSingleNode(xpathSelectExpression), XmlElement)
 
             If preferenceNode IsNot Nothing Then
-                Dim preference As UserPreferences = UserPreferences.FromXml(provider, preferenceNode)
+                Dim preference As GartaNia.Fundamentals.Model.Preferences.UserPreferences = GartaNia.Fundamentals.Model.Preferences.UserPreferences.FromXml(provider, preferenceNode)
 
                 If preference IsNot Nothing Then
                     ' CType throws an InvalidCastException if the element yields a different
@@ -346,7 +346,7 @@ Public Class SearchCriteria
             preferenceNode = TryCast(currentElement.SelectSingleNode(xpathSelectExpression), XmlElement)
 
             If preferenceNode IsNot Nothing Then
-                Dim preference As UserPreferences = UserPreferences.FromXml(provider, preferenceNode)
+                Dim preference As GartaNia.Fundamentals.Model.Preferences.UserPreferences = GartaNia.Fundamentals.Model.Preferences.UserPreferences.FromXml(provider, preferenceNode)
 
                 If preference IsNot Nothing Then
                     .AddressBookSearchPreference = CType(preference, AddressBookSearchUserPreferences)

@@ -335,7 +335,7 @@ Namespace Model
             ' GetParentsBySettingId skips it.
             If sectionSearchResult IsNot Nothing Then folder.AddSection(sectionSearchResult)
 
-            Dim groupGeneralSettings As New Group(Provider, "@SettingGroup_GeneralSettings")
+            Dim groupGeneralSettings As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@SettingGroup_GeneralSettings")
             AddSettingToGroup(groupGeneralSettings, SettingEnum.IndexComponent_IndexPath)
             AddSettingToGroup(groupGeneralSettings, SettingEnum.LicenseService_CurrentLanguage)
             AddSettingToGroup(groupGeneralSettings, SettingEnum.LicenseService_AvailabeRecipientInternalChips)
@@ -364,20 +364,20 @@ Namespace Model
             AddSettingToGroup(groupGeneralSettings, SettingEnum.DailyMail_TimeForSending)
             sectionGeneral.AddGroup(groupGeneralSettings)
 
-            Dim groupLog As New Group(Provider, "@general_log")
+            Dim groupLog As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@general_log")
             AddSettingToGroup(groupLog, SettingEnum.SendLogAboutLoadingSettings)
             AddSettingToGroup(groupLog, SettingEnum.log_ForceCompressLogFiles)
             AddSettingToGroup(groupLog, SettingEnum.log_CompressFilesAfterDays)
             sectionGeneral.AddGroup(groupLog)
 
-            Dim groupDelimiterDefaultColors As New Group(Provider, "@MF_DefaultColoursForDelimiter")
+            Dim groupDelimiterDefaultColors As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@MF_DefaultColoursForDelimiter")
             AddSettingToGroup(groupDelimiterDefaultColors, SettingEnum.MF_DefaulBackColorTitlePanel)
             AddSettingToGroup(groupDelimiterDefaultColors, SettingEnum.MF_DefaulForeColorListOrderCriteria)
             sectionGeneral.AddGroup(groupDelimiterDefaultColors)
             folder.AddSection(sectionGeneral)
 
             ' This group goes into the General section, not a section of its own.
-            Dim groupDownloadAsZip As New Group(Provider, "@DNWE_DownloadAsZip")
+            Dim groupDownloadAsZip As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@DNWE_DownloadAsZip")
             AddSettingToGroup(groupDownloadAsZip, SettingEnum.DNWE_EnableDownloadAsZip)
             AddSettingToGroup(groupDownloadAsZip, SettingEnum.DNWE_EncryptZipFile)
             AddSettingToGroup(groupDownloadAsZip, SettingEnum.DNWE_SetPasswordType)
@@ -388,7 +388,7 @@ Namespace Model
 
             Dim sectionProjects As New Section(Provider, SectionEnum.GeneralFolder_Projects, "@General_SettingsForProjects")
 
-            Dim groupProject As New Group(Provider, "@General_SettingsForProjects")
+            Dim groupProject As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@General_SettingsForProjects")
             AddSettingToGroup(groupProject, SettingEnum.FileSharingFolder)
             AddSettingToGroup(groupProject, SettingEnum.ProjectCenter_ProjectNumberFormat)
             AddSettingToGroup(groupProject, SettingEnum.ProjectCenter_AutoCreateFolderInFileExplorer)
@@ -399,7 +399,7 @@ Namespace Model
 
 
             Dim sectionDocument As New Section(Provider, SectionEnum.GeneralFolder_Document, "@Settings_DocumentsSettings")
-            Dim groupDocuments As New Group(Provider, "@Settings_DocumentsSettings")
+            Dim groupDocuments As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@Settings_DocumentsSettings")
             AddSettingToGroup(groupDocuments, SettingEnum.Doc_AllowDocumentsWithoutTitle)
             AddSettingToGroup(groupDocuments, SettingEnum.DefaultTitleDate)
             AddSettingToGroup(groupDocuments, SettingEnum.DefaultTitleFormat)
@@ -442,7 +442,7 @@ Namespace Model
 
 
             Dim sectionImages As New Section(Provider, SectionEnum.GeneralFolder_Image, "@Settings_Pictures")
-            Dim groupImage As New Group(Provider, "@Settings_Pictures")
+            Dim groupImage As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@Settings_Pictures")
             AddSettingToGroup(groupImage, SettingEnum.ZIPFileCompressPercentSize)
             AddSettingToGroup(groupImage, SettingEnum.TiffImage_UseTiffCompression)
             AddSettingToGroup(groupImage, SettingEnum.Images_DefaultWidthImagesInCards)
@@ -450,7 +450,7 @@ Namespace Model
             folder.AddSection(sectionImages)
 
             Dim sectionAB As New Section(Provider, SectionEnum.GeneralFolder_AddressBook, "@Settings_Addressbook")
-            Dim groupCommonABSettings As New Group(Provider, "@Settings_CommonABSettings")
+            Dim groupCommonABSettings As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@Settings_CommonABSettings")
             AddSettingToGroup(groupCommonABSettings, SettingEnum.CommonAB_DefaultTypeForFavorites)
             AddSettingToGroup(groupCommonABSettings, SettingEnum.CommonAB_TypeOfMainAddressbook)
             AddSettingToGroup(groupCommonABSettings, SettingEnum.CommonAB_ShowColumnExternalUserNumber)
@@ -462,27 +462,27 @@ Namespace Model
             AddSettingToGroup(groupCommonABSettings, SettingEnum.CommonAB_DateRangeForArchivedCasesViaNotification)
             sectionAB.AddGroup(groupCommonABSettings)
 
-            Dim groupAuthorityABSettings As New Group(Provider, "@ShowRelatedDocuments_AddressBookSettings")
+            Dim groupAuthorityABSettings As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@ShowRelatedDocuments_AddressBookSettings")
             AddSettingToGroup(groupAuthorityABSettings, SettingEnum.ShowRelatedDocuments_AddressBook)
             AddSettingToGroup(groupAuthorityABSettings, SettingEnum.ShowRelatedDocuments_AddressBook_ForMainDocument)
             sectionAB.AddGroup(groupAuthorityABSettings)
 
-            Dim groupAO_ABSettings As New Group(Provider, "@Settings_SynchronizedContacts")
+            Dim groupAO_ABSettings As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@Settings_SynchronizedContacts")
             AddSettingToGroup(groupAO_ABSettings, SettingEnum.AO_FromWhereSyncRelatedContacts)
             sectionAB.AddGroup(groupAO_ABSettings)
 
-            Dim groupCompanyLinks As New Group(Provider, "@Settings_CompanyLinks")
+            Dim groupCompanyLinks As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@Settings_CompanyLinks")
             AddSettingToGroup(groupCompanyLinks, SettingEnum.AO_CopySectionLinksForMainAO_AtNewExternalUser)
             sectionAB.AddGroup(groupCompanyLinks)
 
-            Dim groupFreeText As New Group(Provider, "@Settings_ForFreeTextPosition")
+            Dim groupFreeText As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@Settings_ForFreeTextPosition")
             AddSettingToGroup(groupFreeText, SettingEnum.DifferentOccupationPositionsPerContactInOneCompany)
             sectionAB.AddGroup(groupFreeText)
 
-            Dim groupPermissions As New Group(Provider, "@Settings_SettingsForPermissions")
+            Dim groupPermissions As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@Settings_SettingsForPermissions")
             AddSettingToGroup(groupPermissions, SettingEnum.Permissions_ShowEnvelopeInheritedPermissions)
             sectionAB.AddGroup(groupPermissions)
-            Dim groupDisabledContacts As New Group(Provider, "@General_SettingsForDisabledContacts")
+            Dim groupDisabledContacts As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@General_SettingsForDisabledContacts")
             AddSettingToGroup(groupDisabledContacts, SettingEnum.AB_CreateContactAsDisabled_WhenTheyAreNotFoundAndActiveIsFalse)
             AddSettingToGroup(groupDisabledContacts, SettingEnum.AB_RevertContact_WhenTheyAreFoundAndActiveIsTrue)
             sectionAB.AddGroup(groupDisabledContacts)
@@ -490,7 +490,7 @@ Namespace Model
 
 
             Dim sectionSearchFuzziness As New Section(Provider, SectionEnum.GeneralFolder_FuzzinessSearch, "@Settings_SettingsForSearch")
-            Dim groupF As New Group(Provider, "@Settings_SettingsForSearch")
+            Dim groupF As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@Settings_SettingsForSearch")
             AddSettingToGroup(groupF, SettingEnum.OUSearchFuzziness)
             AddSettingToGroup(groupF, SettingEnum.SearchFuzzinessFileFolder)
             AddSettingToGroup(groupF, SettingEnum.SearchFuzzinessDocument)
@@ -509,7 +509,7 @@ Namespace Model
             folder.AddSection(sectionSearchFuzziness)
 
             Dim sectionNotes As New Section(Provider, SectionEnum.GeneralFolder_Notes, "@Settings_SettingsForNotes")
-            Dim groupNotes As New Group(Provider, "@Settings_SettingsForNotes")
+            Dim groupNotes As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@Settings_SettingsForNotes")
             AddSettingToGroup(groupNotes, SettingEnum.LicenseService_Note_DaysFor_DeleteAPINotesFromAPI)
             AddSettingToGroup(groupNotes, SettingEnum.MaxMinutesCountForDisplayPopupNotes)
             AddSettingToGroup(groupNotes, SettingEnum.DisplayPopupNotes_TakeInConsiderationLoggedOnTimeSpan)
@@ -517,7 +517,7 @@ Namespace Model
             folder.AddSection(sectionNotes)
 
             Dim sectionExternalPublish As New Section(Provider, SectionEnum.GeneralFolder_ExternalPublish, "@Settings_SettingsForExternalPublish")
-            Dim groupExternalPublish As New Group(Provider, "@Settings_SettingsForExternalPublish")
+            Dim groupExternalPublish As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@Settings_SettingsForExternalPublish")
             AddSettingToGroup(groupExternalPublish, SettingEnum.ExternalPublish_IsActive)
             AddSettingToGroup(groupExternalPublish, SettingEnum.Publish_MaxAgeAllowedWithModifier)
             sectionExternalPublish.AddGroup(groupExternalPublish)
@@ -525,19 +525,19 @@ Namespace Model
 
             Dim sectionSecurity As New Section(Provider, SectionEnum.Security_General, "@Settings_Security")
 
-            Dim groupPasswordComplexity As New Group(Provider, "@Settings_PasswordComplexity")
+            Dim groupPasswordComplexity As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@Settings_PasswordComplexity")
             AddSettingToGroup(groupPasswordComplexity, SettingEnum.PasswordComplexity_MinimumLength)
             AddSettingToGroup(groupPasswordComplexity, SettingEnum.PasswordComplexity_MustContainDigits)
             AddSettingToGroup(groupPasswordComplexity, SettingEnum.PasswordComplexity_MustContainNonalphanumericCharacters)
             AddSettingToGroup(groupPasswordComplexity, SettingEnum.PasswordComplexity_MustContainBothLowerAndUpperCases)
             AddSettingToGroup(groupPasswordComplexity, SettingEnum.PasswordComplexity_MustContainExtendedASCII)
 
-            Dim groupPasswordHistoryOrder As New Group(Provider, "@Settings_PasswordHistoryOrder")
+            Dim groupPasswordHistoryOrder As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@Settings_PasswordHistoryOrder")
             AddSettingToGroup(groupPasswordHistoryOrder, SettingEnum.UserPasswordHistory_NumberOfHistoryRecords)
             AddSettingToGroup(groupPasswordHistoryOrder, SettingEnum.UserPasswordHistory_DayToChangeItAgain)
             AddSettingToGroup(groupPasswordHistoryOrder, SettingEnum.UserPasswordHistory_NumberOfFirstRecordsCantImportedFromAD)
 
-            Dim groupAuthentication As New Group(Provider, "@Settings_Authentication")
+            Dim groupAuthentication As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@Settings_Authentication")
             AddSettingToGroup(groupAuthentication, SettingEnum.APISettings_SignInThroughAD)
 
             sectionSecurity.AddGroup(groupPasswordComplexity)
@@ -549,7 +549,7 @@ Namespace Model
             Dim sectionConversionServer As Section = Nothing
             If HasLicense(Model.License.LicenseType.ConversionServer) Then
                 sectionConversionServer = New Section(Provider, SectionEnum.GeneralFolder_ConversionServer, "@Settings_SettingsForConversionServer")
-                Dim groupConversionServer As New Group(Provider, "@Settings_ConversionServerSettings")
+                Dim groupConversionServer As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@Settings_ConversionServerSettings")
                 AddSettingToGroup(groupConversionServer, SettingEnum.LibreOffice_SoLocalServer)
                 AddSettingToGroup(groupConversionServer, SettingEnum.LibreOffice_i2pServer)
                 AddSettingToGroup(groupConversionServer, SettingEnum.ConversionServer_RestartStartCounter)
@@ -562,7 +562,7 @@ Namespace Model
             End If
 
             Dim sectionExplorers As New Section(Provider, SectionEnum.GeneralFolder_Explorers, "@Settings_SettingsForExplorers")
-            Dim groupExplorers As New Group(Provider, "@Settings_SettingsForExplorers")
+            Dim groupExplorers As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@Settings_SettingsForExplorers")
             AddSettingToGroup(groupExplorers, SettingEnum.NumberCasesShownInCaseExplorer)
             AddSettingToGroup(groupExplorers, SettingEnum.FileExp_HierarchInsideColumn)
             AddSettingToGroup(groupExplorers, SettingEnum.FileExp_ShowFilesInsideSubFolder)
@@ -585,7 +585,7 @@ Namespace Model
 
             If HasLicense(Model.License.LicenseType.DiscardingDocuments) Then
                 Dim sectionAutoDiscarding As New Section(Provider, SectionEnum.GeneralFolder_AutomaticDiscarding, "@General_SettingsForDiscarding")
-                Dim groupDiscardingSettings As New Group(Provider, "@General_DiscardingSettings")
+                Dim groupDiscardingSettings As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@General_DiscardingSettings")
                 AddSettingToGroup(groupDiscardingSettings, SettingEnum.Discarding_AvailableInDiscardExplorer)
                 sectionAutoDiscarding.AddGroup(groupDiscardingSettings)
                 folder.AddSection(sectionAutoDiscarding)
@@ -593,14 +593,14 @@ Namespace Model
 
             If HasLicense(Model.License.LicenseType.DigitalPost) Then
                 Dim sectionDigitalPost As New Section(Provider, SectionEnum.GeneralFolder_EBooksIntegration, "@General_DigitalPost")
-                Dim groupSenderSystems As New Group(Provider, "@General_SenderSystems")
+                Dim groupSenderSystems As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@General_SenderSystems")
                 AddSettingToGroup(groupSenderSystems, SettingEnum.EBooksIntegration_Sender_LogicalAddressForDanishMessages)
                 AddSettingToGroup(groupSenderSystems, SettingEnum.EBooksIntegration_Sender_SedexAccount)
                 AddSettingToGroup(groupSenderSystems, SettingEnum.EBooksIntegration_Sender_SedexPassword)
                 AddSettingToGroup(groupSenderSystems, SettingEnum.DigitalPost_CheckSertificateIfIsRevoked)
                 sectionDigitalPost.AddGroup(groupSenderSystems)
 
-                Dim groupReceviingSystems As New Group(Provider, "@General_RecevingSystems")
+                Dim groupReceviingSystems As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@General_RecevingSystems")
                 AddSettingToGroup(groupReceviingSystems, SettingEnum.Folders_ReceivingSystemFor_DigitalPost_Folder)
                 sectionDigitalPost.AddGroup(groupReceviingSystems)
 
@@ -608,7 +608,7 @@ Namespace Model
             End If
 
             Dim sectionHotkeys As New Section(Provider, SectionEnum.GeneralFolder_Hotkeys, "@Settings_HotkeysSettings")
-            Dim sectionHotkeysGroup As New Group(Provider, "@Settings_HotkeysSettings")
+            Dim sectionHotkeysGroup As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@Settings_HotkeysSettings")
             AddSettingToGroup(sectionHotkeysGroup, SettingEnum.EnterAsHotkeyInDocExplorer)
             sectionHotkeys.AddGroup(sectionHotkeysGroup)
             folder.AddSection(sectionHotkeys)
@@ -616,12 +616,12 @@ Namespace Model
             If HasLicense(Model.License.LicenseType.MapIntegration) Then
                 Dim sectionMapIntegrartion As New Section(Provider, SectionEnum.GeneralFolder_MapIntegrartion, "@Map_Integration")
 
-                Dim groupMapCommonSettings As New Group(Provider, "@General_Common")
+                Dim groupMapCommonSettings As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@General_Common")
                 AddSettingToGroup(groupMapCommonSettings, SettingEnum.Map_Methods)
                 AddSettingToGroup(groupMapCommonSettings, SettingEnum.Map_ChoiceOptions)
                 sectionMapIntegrartion.AddGroup(groupMapCommonSettings)
 
-                Dim groupKMS As New Group(Provider, "@Map_KMSMethods")
+                Dim groupKMS As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@Map_KMSMethods")
                 AddSettingToGroup(groupKMS, SettingEnum.Map_KMS_System)
                 AddSettingToGroup(groupKMS, SettingEnum.Map_KMS_Password)
                 AddSettingToGroup(groupKMS, SettingEnum.Map_KMS_Magistrat)
@@ -634,7 +634,7 @@ Namespace Model
 
             If HasLicense(Model.License.LicenseType.PublicAccess) Then
                 Dim sectionPublicAccess As New Section(Provider, SectionEnum.GeneralFolder_PublicAccess, "@General_PublicAccess")
-                Dim groupPublicAccess As New Group(Provider, "@General_PublicAccess")
+                Dim groupPublicAccess As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@General_PublicAccess")
                 AddSettingToGroup(groupPublicAccess, SettingEnum.ACS_ActiveApplications)
                 AddSettingToGroup(groupPublicAccess, SettingEnum.ACS_URLForApplication)
                 AddSettingToGroup(groupPublicAccess, SettingEnum.DF_MaximumSearchResults)
@@ -646,12 +646,12 @@ Namespace Model
             End If
 
             Dim sectionOfficeIntegration As New Section(Provider, SectionEnum.GeneralFolder_OfficeIntegration, "@Genral_OutlookIntegration")
-            Dim groupOv As New Group(Provider, "@Genral_OutlookIntegration")
+            Dim groupOv As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@Genral_OutlookIntegration")
             AddSettingToGroup(groupOv, SettingEnum.Outlook_ShowAddin)
             AddSettingToGroup(groupOv, SettingEnum.OpenEmailInSMWhenOpenedIn)
             sectionOfficeIntegration.AddGroup(groupOv)
 
-            Dim groupEmailDispatching As New Group(Provider, "@General_SettingsForEmails")
+            Dim groupEmailDispatching As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@General_SettingsForEmails")
             AddSettingToGroup(groupEmailDispatching, SettingEnum.DaysForArchiveMailProcessResults)
             AddSettingToGroup(groupEmailDispatching, SettingEnum.SMTPServer_SysNotificationEmail)
             AddSettingToGroup(groupEmailDispatching, SettingEnum.Smtp_TimeOutQueue)
@@ -676,7 +676,7 @@ Namespace Model
             AddSettingToGroup(groupEmailDispatching, SettingEnum.LicenseService_ServiceAccountPassword)
             sectionOfficeIntegration.AddGroup(groupEmailDispatching)
 
-            Dim groupDailyMail As New Group(Provider, "@General_DailyMail")
+            Dim groupDailyMail As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@General_DailyMail")
             AddSettingToGroup(groupDailyMail, SettingEnum.DailyMail_ShowImportAfterSorting)
             AddSettingToGroup(groupDailyMail, SettingEnum.DailyMail_ShowCorrespondanceAfterSorting)
             sectionOfficeIntegration.AddGroup(groupDailyMail)
@@ -686,7 +686,7 @@ Namespace Model
 
             If HasLicense(Model.License.LicenseType.DistributedDelivery) Then
                 Dim sectionUpdate As New Section(Provider, SectionEnum.GeneralFolder_UpdateInfo, "@Setting_UpdateInfo")
-                Dim groupUpdate As New Group(Provider, "@Setting_UpdateInfo")
+                Dim groupUpdate As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@Setting_UpdateInfo")
 
                 AddSettingToGroup(groupUpdate, SettingEnum.LatestVersion)
                 AddSettingToGroup(groupUpdate, SettingEnum.UpdateVersions_UrlForAllUsers)
@@ -698,7 +698,7 @@ Namespace Model
 
             Dim sectionElectronicSigning As New Section(Provider, SectionEnum.GeneralFolder_ElectronicSigning, "@Sign_ElectronicSigning")
 
-            Dim groupElectronicSigning As New Group(Provider, "@Sign_ElectronicSigning")
+            Dim groupElectronicSigning As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@Sign_ElectronicSigning")
             AddSettingToGroup(groupElectronicSigning, SettingEnum.Sign_RequreValidationOfElectronicSigning)
             AddSettingToGroup(groupElectronicSigning, SettingEnum.Sign_ShowOnlyProblemsInValidation)
             AddSettingToGroup(groupElectronicSigning, SettingEnum.Sign_ValidateDocument_WhenDocumentIsCheck_In)
@@ -717,7 +717,7 @@ Namespace Model
 
             sectionElectronicSigning.AddGroup(groupElectronicSigning)
 
-            Dim OGroupElectronicSignatures As New Group(Provider, "@Settings_ElectronicSignatures")
+            Dim OGroupElectronicSignatures As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@Settings_ElectronicSignatures")
             AddSettingToGroup(OGroupElectronicSignatures, SettingEnum.ElectronicSignatures_FirstStep)
             AddSettingToGroup(OGroupElectronicSignatures, SettingEnum.ElectronicSignatures_SecondStep)
             AddSettingToGroup(OGroupElectronicSignatures, SettingEnum.ElectronicSignatures_ThirdStep)
@@ -725,7 +725,7 @@ Namespace Model
 
             sectionElectronicSigning.AddGroup(OGroupElectronicSignatures)
 
-            Dim OGroupDigitalSignatures As New Group(Provider, "@Settings_DigitalSignatures")
+            Dim OGroupDigitalSignatures As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@Settings_DigitalSignatures")
             AddSettingToGroup(OGroupDigitalSignatures, SettingEnum.DigitalSignatures_FirstStep)
             AddSettingToGroup(OGroupDigitalSignatures, SettingEnum.DigitalSignatures_SecondStep)
             AddSettingToGroup(OGroupDigitalSignatures, SettingEnum.DigitalSignatures_ThirdStep)
@@ -736,7 +736,7 @@ Namespace Model
             folder.AddSection(sectionElectronicSigning)
 
             Dim sectionCVR As New Section(Provider, SectionEnum.GeneralFolder_CVR, "@general_CVR")
-            Dim groupCVR As New Group(Provider, "@general_CVR")
+            Dim groupCVR As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@general_CVR")
             AddSettingToGroup(groupCVR, SettingEnum.CVR_Current_RecipientSetting)
             AddSettingToGroup(groupCVR, SettingEnum.CVR_Setting_Suffix_Mode)
             AddSettingToGroup(groupCVR, SettingEnum.CVR_Setting_Suffix)
@@ -747,7 +747,7 @@ Namespace Model
             ' General folder. GetParentsBySettingId therefore reports FolderEnum.General for its
             ' settings.
             Dim sectionSMTP As New Section(Provider, SectionEnum.TaskFolder_SMTP, "@Settings_EmailServer")
-            Dim groupServerSMTP As New Group(Provider, "@SettingGroup_Smtp")
+            Dim groupServerSMTP As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@SettingGroup_Smtp")
             AddSettingToGroup(groupServerSMTP, SettingEnum.ExternalRecipientSetting)
             AddSettingToGroup(groupServerSMTP, SettingEnum.SMTPServer_SMTPServerURL)
             AddSettingToGroup(groupServerSMTP, SettingEnum.SMTPServer_Port)
@@ -758,7 +758,7 @@ Namespace Model
             AddSettingToGroup(groupServerSMTP, SettingEnum.i2p_UserPassword)
             sectionSMTP.AddGroup(groupServerSMTP)
 
-            Dim groupModernAuthentication As New Group(Provider, "@Setting_ModernAuthentication")
+            Dim groupModernAuthentication As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@Setting_ModernAuthentication")
             AddSettingToGroup(groupModernAuthentication, SettingEnum.DNWEAuthenticationService_ApiKey)
             AddSettingToGroup(groupModernAuthentication, SettingEnum.DNWEAuthenticationService_ServerUrl)
             AddSettingToGroup(groupModernAuthentication, SettingEnum.DNWEAuthenticationService_ClientId)
@@ -767,7 +767,7 @@ Namespace Model
 
             ' This label is plain text, without the leading @ that the other label keys use.
             Dim sectionEntraId As New Section(Provider, SectionEnum.GeneralFolder_EntraId, "Entra ID")
-            Dim groupEntraId As New Group(Provider, "Entra ID")
+            Dim groupEntraId As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "Entra ID")
             AddSettingToGroup(groupEntraId, SettingEnum.OneDrive_ClientId)
             AddSettingToGroup(groupEntraId, SettingEnum.OneDrive_ClientSecret)
             AddSettingToGroup(groupEntraId, SettingEnum.OneDrive_TenantId)
@@ -789,14 +789,14 @@ Namespace Model
 
             Dim sectionGeneral As New Section(Provider, SectionEnum.OutlookFolder_General, "@SettingItem_General")
 
-            Dim groupScanMail As New Group(Provider, "@scanmail_ScanNoteMailSetting")
+            Dim groupScanMail As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@scanmail_ScanNoteMailSetting")
             AddSettingToGroup(groupScanMail, SettingEnum.NoteMail_ListOfMailBoxNotOrUsers)
             AddSettingToGroup(groupScanMail, SettingEnum.ImportAllFoldersFromMainInboxOutlook)
             AddSettingToGroup(groupScanMail, SettingEnum.NoteMail_APIImportMailboxes)
 
             sectionGeneral.AddGroup(groupScanMail)
 
-            Dim groupDocumentSettings As New Group(Provider, "@General_DocumentSettings")
+            Dim groupDocumentSettings As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@General_DocumentSettings")
             AddSettingToGroup(groupDocumentSettings, SettingEnum.NoteMail_Metadata)
             AddSettingToGroup(groupDocumentSettings, SettingEnum.ExtraMetadata_NumberOfAvailableMetadatas)
             AddSettingToGroup(groupDocumentSettings, SettingEnum.NoImportOnlyAttachedFiles)
@@ -814,18 +814,18 @@ Namespace Model
 
             Dim sectionEMail As New Section(Provider, SectionEnum.TaskFolder_Email, "@SettingGroup_EMailsGroup")
 
-            Dim groupEmailStatistic As New Group(Provider, "@Setting_Notification_Status")
+            Dim groupEmailStatistic As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@Setting_Notification_Status")
             AddSettingToGroup(groupEmailStatistic, SettingEnum.SendStatus)
             sectionEMail.AddGroup(groupEmailStatistic)
 
-            Dim groupOverdueEmail As New Group(Provider, "@General_SettingsForOverdueTaskReminders")
+            Dim groupOverdueEmail As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@General_SettingsForOverdueTaskReminders")
             AddSettingToGroup(groupOverdueEmail, SettingEnum.SendEmailReminder_IntervalDO)
             AddSettingToGroup(groupOverdueEmail, SettingEnum.SendEmailReminder_GroupToAddIn)
             AddSettingToGroup(groupOverdueEmail, SettingEnum.SendEmailReminder_GroupGetReminders)
             AddSettingToGroup(groupOverdueEmail, SettingEnum.SendEmailReminder_AddITInTask)
             sectionEMail.AddGroup(groupOverdueEmail)
 
-            Dim groupNotification As New Group(Provider, "@setting_SettingsForNotification")
+            Dim groupNotification As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@setting_SettingsForNotification")
             AddSettingToGroup(groupNotification, SettingEnum.Notification_ExtraText)
             AddSettingToGroup(groupNotification, SettingEnum.Notification_ExtraLink)
             AddSettingToGroup(groupNotification, SettingEnum.SendForUpdatedCheckInOutDocumentStatements)
@@ -836,7 +836,7 @@ Namespace Model
             folder.AddSection(sectionEMail)
 
             Dim sectionSystemInfo As New Section(Provider, SectionEnum.SystemInfo_SystemInfo, "@Settings_SystemInfo")
-            Dim groupSystemInfo As New Group(Provider, "@Settings_SystemInfo")
+            Dim groupSystemInfo As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@Settings_SystemInfo")
             AddSettingToGroup(groupSystemInfo, SettingEnum.SystemInfo_RecepientsOfEmails)
             AddSettingToGroup(groupSystemInfo, SettingEnum.SystemInfo_DiskFreeSpaceStatementMBytes)
             sectionSystemInfo.AddGroup(groupSystemInfo)
@@ -850,7 +850,7 @@ Namespace Model
             Dim folder As New Folder(Provider, FolderEnum.WorkFlow, "@Workflow_WorkflowSettings")
             Dim sectionWorkFlow As New Section(Provider, SectionEnum.WorkFlowFolder_General, "@Workflow_WorkflowGeneralSettings")
 
-            Dim groupWorkFlow As New Group(Provider, "@Workflow_WorkflowGeneralSettings")
+            Dim groupWorkFlow As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@Workflow_WorkflowGeneralSettings")
             AddSettingToGroup(groupWorkFlow, SettingEnum.NumberDaysBackShownInWorkflowExplorer)
             sectionWorkFlow.AddGroup(groupWorkFlow)
             folder.AddSection(sectionWorkFlow)
@@ -861,7 +861,7 @@ Namespace Model
         Private Sub CreateMobileSettingsFolder()
             Dim folder As New Folder(Provider, FolderEnum.Mobile, "@General_MobileSettings")
             Dim sectionMobileGeneral As New Section(Provider, SectionEnum.MobileFolder_General, "@SettingItem_General")
-            Dim groupMobileSettings As New Group(Provider, "@General_MobileSettings")
+            Dim groupMobileSettings As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@General_MobileSettings")
             AddSettingToGroup(groupMobileSettings, SettingEnum.MobileApp_ServerAddress)
             AddSettingToGroup(groupMobileSettings, SettingEnum.MobileApp_AllowLoginManyTime)
             AddSettingToGroup(groupMobileSettings, SettingEnum.MobileApp_NumbersOfAttemptsBeforeLockoutFromAccount)
@@ -876,7 +876,7 @@ Namespace Model
         Private Sub CreateDNWESettingsFolder()
             Dim folder As New Folder(Provider, FolderEnum.DNWE, "@General_DNWESettings")
             Dim sectionDNWEGeneral As New Section(Provider, SectionEnum.DNWEFolder_General, "@SettingItem_General")
-            Dim groupDNWESettings As New Group(Provider, "@General_DNWESettings")
+            Dim groupDNWESettings As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@General_DNWESettings")
             AddSettingToGroup(groupDNWESettings, SettingEnum.DNWE_ActiveAdminURL)
             AddSettingToGroup(groupDNWESettings, SettingEnum.Folder_Window_AllowUploadEDocFiles)
             AddSettingToGroup(groupDNWESettings, SettingEnum.LanguageToDisplay)
@@ -901,7 +901,7 @@ Namespace Model
             folder.AddSection(sectionDNWEGeneral)
 
             Dim sectionDNWENotificationService As New Section(Provider, SectionEnum.DNWEFolder_NotificationService, "@Settings_DNWENotificationService")
-            Dim groupDNWENotificationsPublishedDoc As New Group(Provider, "@Settings_NotificationsForPublishedDocs")
+            Dim groupDNWENotificationsPublishedDoc As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@Settings_NotificationsForPublishedDocs")
             AddSettingToGroup(groupDNWENotificationsPublishedDoc, SettingEnum.DNWE_NS_UseShortDescriptionAllDocsToBePublished)
             AddSettingToGroup(groupDNWENotificationsPublishedDoc, SettingEnum.DNWENotificationService_SendTime)
             AddSettingToGroup(groupDNWENotificationsPublishedDoc, SettingEnum.DNWE_NS_IncludeInEmailTextShortDescriptionTitleOfDocsToBePublished)
@@ -910,7 +910,7 @@ Namespace Model
             AddSettingToGroup(groupDNWENotificationsPublishedDoc, SettingEnum.PublishedAgendas_Number_DaysAfterCaseIsAutomaticArchived)
             AddSettingToGroup(groupDNWENotificationsPublishedDoc, SettingEnum.PublishedAgendas_DaysBeforeMeetingToReminderAttendee)
             sectionDNWENotificationService.AddGroup(groupDNWENotificationsPublishedDoc)
-            Dim groupDNWENotificationsDiscussions As New Group(Provider, "@Settings_NotificationsForDiscussions")
+            Dim groupDNWENotificationsDiscussions As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@Settings_NotificationsForDiscussions")
             AddSettingToGroup(groupDNWENotificationsDiscussions, SettingEnum.Discussion_NumberDaysRemains_ToSendNotificationThePollExpires)
             AddSettingToGroup(groupDNWENotificationsDiscussions, SettingEnum.Discussion_NumberDaysRemains_ForVotingWhenPollIsCreated)
             AddSettingToGroup(groupDNWENotificationsDiscussions, SettingEnum.Discussion_NumberDaysRemains_ForVotingWhenPollIsCreated_External)
@@ -921,7 +921,7 @@ Namespace Model
             folder.AddSection(sectionDNWENotificationService)
 
             Dim sectionSecurity = New Section(Provider, SectionEnum.DNWEFolder_Security, "@Sign_Security")
-            Dim groupSecurity As New Group(Provider, "@Sign_Security")
+            Dim groupSecurity As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@Sign_Security")
             AddSettingToGroup(groupSecurity, SettingEnum.Security_SendBlockSessionAndIPEmail)
             AddSettingToGroup(groupSecurity, SettingEnum.FailedAttemptsForCaptchaIsDisplayd)
             AddSettingToGroup(groupSecurity, SettingEnum.MobileApp_AllowLoginsFromMoreThanOneIPAddress)
@@ -932,7 +932,7 @@ Namespace Model
             AddSettingToGroup(groupSecurity, SettingEnum.MobileApp_AllowOneClickLogin)
             sectionSecurity.AddGroup(groupSecurity)
 
-            Dim groupAuthentication As New Group(Provider, "@Settings_Authentication")
+            Dim groupAuthentication As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@Settings_Authentication")
             AddSettingToGroup(groupAuthentication, SettingEnum.DNWEAuthentication_RequireEmailWhenLogin)
             AddSettingToGroup(groupAuthentication, SettingEnum.DNWEAuthentication_RequirePhoneWhenLogin)
             AddSettingToGroup(groupAuthentication, SettingEnum.DNWEAuthentication_OnDemandAskForEmailOrPhone)
@@ -951,8 +951,8 @@ Namespace Model
                 Dim sectionInternal As New Section(Provider, SectionEnum.Agenda_Internal, "@General_Internal")
                 Dim sectionExternal As New Section(Provider, SectionEnum.Agenda_External, "@External_External")
 
-                Dim groupAgendaInternal As New Group(Provider, "@General_Internal")
-                Dim groupAgendaExternal As New Group(Provider, "@External_External")
+                Dim groupAgendaInternal As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@General_Internal")
+                Dim groupAgendaExternal As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@External_External")
 
                 ' This setting additionally needs the AgendaExternalUsers module.
                 If HasLicense(Model.License.LicenseType.AgendaExternalUsers) Then
@@ -997,30 +997,30 @@ Namespace Model
                 AddSettingToGroup(groupAgendaExternal, SettingEnum.Agenda_ExternalParticipants_LocationCountry)
                 sectionExternal.AddGroup(groupAgendaExternal)
 
-                Dim groupGeneralSettings As New Group(Provider, "@general_general")
+                Dim groupGeneralSettings As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@general_general")
                 AddSettingToGroup(groupGeneralSettings, SettingEnum.Agenda_Allow_Comment_In_Calendar)
 
                 sectionGeneral.AddGroup(groupGeneralSettings)
 
-                Dim groupAgendaConvertAttachmentsToPDF As New Group(Provider, "@Agenda_ConvertAttachmentesToPDF")
+                Dim groupAgendaConvertAttachmentsToPDF As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@Agenda_ConvertAttachmentesToPDF")
                 AddSettingToGroup(groupAgendaConvertAttachmentsToPDF, SettingEnum.Agenda_Convert_DocsToPDF_WhenAdded_To_AgendaPoint)
                 AddSettingToGroup(groupAgendaConvertAttachmentsToPDF, SettingEnum.Agenda_Convert_DocsToPDF_WhenAdded_To_AgendaAssignment)
                 AddSettingToGroup(groupAgendaConvertAttachmentsToPDF, SettingEnum.Agenda_Convert_DocsToPDF_WhenAdded_To_Discussion)
                 AddSettingToGroup(groupAgendaConvertAttachmentsToPDF, SettingEnum.Assignment_Convert_DocsToPDF_WhenAdded_To_AgendaAssignment)
                 sectionGeneral.AddGroup(groupAgendaConvertAttachmentsToPDF)
 
-                Dim groupAgendaAlerts As New Group(Provider, "@Alert_Alerts")
+                Dim groupAgendaAlerts As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@Alert_Alerts")
                 AddSettingToGroup(groupAgendaAlerts, SettingEnum.Agenda_ParticipatingAddedToDiscussion_CreateVoteReminder)
                 AddSettingToGroup(groupAgendaAlerts, SettingEnum.Agenda_ParticipatingAddedToDiscussion_CreateCommentReminder)
                 AddSettingToGroup(groupAgendaAlerts, SettingEnum.Agenda_AddAgendaPoint_CreateTopicFollowUpReminder)
                 AddSettingToGroup(groupAgendaAlerts, SettingEnum.Agenda_AddPostponedTask_CreateTaskFollowUpReminder)
                 sectionGeneral.AddGroup(groupAgendaAlerts)
 
-                Dim groupExplorer As New Group(Provider, "@general_explorer")
+                Dim groupExplorer As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@general_explorer")
                 AddSettingToGroup(groupExplorer, SettingEnum.Agenda_TaskOwner_ShowArchivedItemsInTaskExplorer)
                 sectionGeneral.AddGroup(groupExplorer)
 
-                Dim groupNotificationsPublishedAgendas As New Group(Provider, "@NotificationsPublishedAgendas")
+                Dim groupNotificationsPublishedAgendas As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@NotificationsPublishedAgendas")
                 AddSettingToGroup(groupNotificationsPublishedAgendas, SettingEnum.PublishedAgenda_SendReminder)
 
                 sectionGeneral.AddGroup(groupNotificationsPublishedAgendas)
@@ -1068,7 +1068,7 @@ Namespace Model
 
         Private Function CreateHiddenSection() As Section
             Dim section As New Section(Provider, SectionEnum.Unvisible, "@General_Invisible")    'Settings, which visibility=false
-            Dim invisibleGroup As New Group(Provider, "@General_HiddenSetting")
+            Dim invisibleGroup As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@General_HiddenSetting")
             AddSettingToGroup(invisibleGroup, SettingEnum.AutomaticSearchPanelInOfficeIsOpened)
             AddSettingToGroup(invisibleGroup, SettingEnum.ArchiveDB_FinishProcess)
             AddSettingToGroup(invisibleGroup, SettingEnum.BackupSettings_LastDateTimeBackup)
@@ -1149,7 +1149,7 @@ Namespace Model
 
         Private Function CreateSearchResultSection() As Section
             Dim section As New Section(Provider, SectionEnum.GeneralFolder_SearchResult, "@General_SearchResult")    'Settings, for search result
-            Dim groupSearchResult As New Group(Provider, "@General_SearchResult")
+            Dim groupSearchResult As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@General_SearchResult")
 
             section.AddGroup(groupSearchResult)
 
@@ -1236,8 +1236,8 @@ Namespace Model
             Dim ret As Double = 0
             Dim Value = GartaNia.Fundamentals.Model.Setting.Value.LoadById(provider, setting)
             If Value IsNot Nothing AndAlso TypeOf Value Is DoubleValue Then
-                Dim minDateOADate As Double = General.MIN_DATE_2DIGIT_YEAR.ToOADate
-                Dim maxDateOADate As Double = General.MAX_REAL_DATE.ToOADate
+                Dim minDateOADate As Double = GartaNia.Fundamentals.General.MIN_DATE_2DIGIT_YEAR.ToOADate
+                Dim maxDateOADate As Double = GartaNia.Fundamentals.General.MAX_REAL_DATE.ToOADate
                 ret = CType(Value, DoubleValue)(TypeSetting.AdminSetting)
                 If ret > minDateOADate AndAlso ret < maxDateOADate Then
                     Return ret

@@ -2,11 +2,12 @@ Imports System.Xml
 
 Namespace Objects
   ''' <summary>
-  ''' Bindable list of ObjectBase items that saves to XML as one element named after the runtime
+  ''' Bindable list of items that saves to XML as one element named after the runtime
   ''' list type, with one child element per item, and reads such an element back (each child into a
-  ''' new item through the item's FromXml). Written from the list classes that derive from it.
+  ''' new item through the item's FromXml). Only ObjectBase items take part in the XML. Written
+  ''' from the list classes that derive from it.
   ''' </summary>
-  Public MustInherit Class BindingListBase(Of T As ObjectBase)
+  Public MustInherit Class BindingListBase(Of T)
     Inherits System.ComponentModel.BindingList(Of T)
 
     Public Sub New()
@@ -17,7 +18,8 @@ Namespace Objects
       Dim currentElement As XmlElement = parentElement.OwnerDocument.CreateElement(Me.GetType.Name)
       parentElement.AppendChild(currentElement)
       For Each item As T In Me
-        If item IsNot Nothing Then item.ToXml(currentElement)
+        Dim objectItem As ObjectBase = TryCast(CObj(item), ObjectBase)
+        If objectItem IsNot Nothing Then objectItem.ToXml(currentElement)
       Next
       Return currentElement
     End Function
@@ -37,7 +39,8 @@ Namespace Objects
         Dim childElement As XmlElement = TryCast(child, XmlElement)
         If childElement IsNot Nothing Then
           Dim item As T = CType(Activator.CreateInstance(GetType(T)), T)
-          item.FromXml(childElement)
+          Dim objectItem As ObjectBase = TryCast(CObj(item), ObjectBase)
+          If objectItem IsNot Nothing Then objectItem.FromXml(childElement)
           Me.Add(item)
         End If
       Next

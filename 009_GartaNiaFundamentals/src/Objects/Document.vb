@@ -523,7 +523,7 @@ Namespace Objects
       End Get
     End Property
 
-    Public Property CustomData As String
+    Public Property CustomData As String Implements ICustomData.CustomData
       Get
         Return _customData
       End Get
@@ -542,14 +542,14 @@ Namespace Objects
     End Property
 
 
-    Public Function GetPrimaryKey() As Integer
+    Public Function GetPrimaryKey() As Integer Implements IEditableObject.GetPrimaryKey
       ' _Id is the _id field; VB identifiers ignore case.
       Return _Id
     End Function
     ''' <summary>
     ''' An Id of 0 counts as not created; any non-zero value, negative included, counts as created.
     ''' </summary>
-    Public Function ObjectIsCreated() As Boolean
+    Public Function ObjectIsCreated() As Boolean Implements IEditableObject.ObjectIsCreated
       Return _Id <> 0
     End Function
 

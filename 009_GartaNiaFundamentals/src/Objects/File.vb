@@ -60,7 +60,7 @@ Public Class File
     Public Property LastEditedBy_DisplayName As String
 
     Public Property IsLockedBy As Integer
-    Public Property CustomData As String
+    Public Property CustomData As String Implements GartaNia.Fundamentals.Interfaces.Designer.ICustomData.CustomData
     Public Function GetPrimaryKey() As Integer Implements Interfaces.Designer.IEditableObject.GetPrimaryKey
         Return Id
     End Function

@@ -132,7 +132,7 @@ Partial Public Class LabelHashTable
 	''' <param name="parseParams">If True returns parameters parsed in. Set False because labels for email are send to email server not parsed in.</param>
 	''' <param name="args">List of parameter values</param>
 	''' <returns></returns>
-	Public Function GetLabel([Alias] As String, parseParams As Boolean, ParamArray args() As String) As String
+	Public Function GetLabel([Alias] As String, parseParams As Boolean, ParamArray args() As String) As String Implements ILabel.GetLabel
 		' Without parsing, args reach Label.ToString unresolved and "/#empty#/" is not mapped to
 		' an empty string.
 		If Not parseParams Then
@@ -152,7 +152,7 @@ Partial Public Class LabelHashTable
 		End If
 	End Function
 
-	Public Function GetLabel([Alias] As String, ParamArray args As String()) As String
+	Public Function GetLabel([Alias] As String, ParamArray args As String()) As String Implements ILabel.GetLabel
 		' recursion - if args contain alias
 		If Not args Is Nothing AndAlso args.Length() > 0 Then
 			For index As Integer = 0 To args.Length() - 1
@@ -173,7 +173,7 @@ Partial Public Class LabelHashTable
 		Return [Alias]
 	End Function
 
-	Public Function GetLabel([Alias] As String) As String
+	Public Function GetLabel([Alias] As String) As String Implements ILabel.GetLabel
 		Dim getLabelResult = Me([Alias])
 
 		If (Not getLabelResult Is Nothing) Then
@@ -183,7 +183,7 @@ Partial Public Class LabelHashTable
 		Return [Alias]
 	End Function
 
-	Public Function GetLabelIfIsLabel([Alias] As String) As String
+	Public Function GetLabelIfIsLabel([Alias] As String) As String Implements ILabel.GetLabelIfIsLabel
 		If String.IsNullOrEmpty([Alias]) Then
 			Return String.Empty
 		ElseIf [Alias].StartsWith("@") Then

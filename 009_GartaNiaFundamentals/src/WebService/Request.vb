@@ -77,14 +77,14 @@ Namespace WebService
 		''' The value must be Base64, or Convert throws a FormatException.
 		''' </summary>
 		Public Function GetByteArray(ByVal name As String) As Byte()
-			Return Convert.FromBase64String(GetString(name))
+			Return System.Convert.FromBase64String(GetString(name))
 		End Function
 
 		Public Function GetInteger(ByVal name As String) As Integer
 			If Me.Parameters(name.ToLower) Is Nothing Then
 				Throw New ArgumentException("Missing argument in web service call.", name)
 			End If
-			Return Empty2Int(Me.Parameters(name.ToLower), 0)
+			Return GartaNia.Fundamentals.General.Empty2Int(Me.Parameters(name.ToLower), 0)
 		End Function
 
 		Public Function GetLong(ByVal name As String) As Long
@@ -109,14 +109,14 @@ Namespace WebService
 			If Me.Parameters(name.ToLower) Is Nothing Then
 				Throw New ArgumentException("Missing argument in web service call.", name)
 			End If
-			Return Empty2Dbl(Me.Parameters(name.ToLower), 0.0R)
+			Return GartaNia.Fundamentals.General.Empty2Dbl(Me.Parameters(name.ToLower), 0.0R)
 		End Function
 
 		Public Function GetBoolean(ByVal name As String) As Boolean
 			If Me.Parameters(name.ToLower) Is Nothing Then
 				Throw New ArgumentException("Missing argument in web service call.", name)
 			End If
-			Return Empty2Bool(Me.Parameters(name.ToLower), False)
+			Return GartaNia.Fundamentals.General.Empty2Bool(Me.Parameters(name.ToLower), False)
 		End Function
 
 		''' <summary>

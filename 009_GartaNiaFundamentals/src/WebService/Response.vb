@@ -58,7 +58,7 @@ Public Class Response
         If Model.Providers.WebService.Provider.IsBase64String(response) AndAlso response.ToLower() <> "true" Then
             Dim number As Double
             If Not Double.TryParse(response, Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture, number) AndAlso Not response.ToLower().StartsWith("<object>") Then
-                Dim bytes As Byte() = Convert.FromBase64String(response)
+                Dim bytes As Byte() = System.Convert.FromBase64String(response)
                 Try
                     response = CompressWrapper.ByteArrayToString(CompressWrapper.DeCompressBytes(bytes, 1))
                 Catch ex As Exception

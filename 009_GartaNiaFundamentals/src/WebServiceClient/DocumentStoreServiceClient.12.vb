@@ -104,7 +104,7 @@ Namespace WebServiceClient
 
             ' The content travels in JSON as Base64 text; for example the bytes 1, 2, 3 arrive as
             ' "AQID". Text that is not valid Base64 raises FormatException here.
-            Return Convert.FromBase64String(result.Value)
+            Return System.Convert.FromBase64String(result.Value)
         End Function
 
         Public Async Function SaveByteArrayToPathAsync(fullPath As String, array As Byte()) As Task
@@ -113,7 +113,7 @@ Namespace WebServiceClient
             Dim request = New SaveByteArrayToPathRequest() With
                 {
                     .fullPath = fullPath,
-                    .array = If(array IsNot Nothing, Convert.ToBase64String(array), Nothing)
+                    .array = If(array IsNot Nothing, System.Convert.ToBase64String(array), Nothing)
                 }
 
             ' Send the request
@@ -135,7 +135,7 @@ Namespace WebServiceClient
                 Return Nothing
             End If
 
-            Return Convert.FromBase64String(result.Value)
+            Return System.Convert.FromBase64String(result.Value)
         End Function
 
         Public Async Function CreateFolderAsync(path As String) As Task

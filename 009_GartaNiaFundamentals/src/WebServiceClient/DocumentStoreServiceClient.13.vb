@@ -36,7 +36,7 @@ Partial Public Class DocumentStoreServiceClient
         ' Convert.ToBase64String throws on Nothing, so a missing buffer is sent as Nothing
         ' instead. Three bytes {1, 2, 3} become the four characters "AQID".
         Dim request = New SaveFileRequest With {
-            .byteData = If(byteData Is Nothing, Nothing, Convert.ToBase64String(byteData)),
+            .byteData = If(byteData Is Nothing, Nothing, System.Convert.ToBase64String(byteData)),
             .pathTosave = pathTosave
         }
         Return (Await Me.SendJsonPostRequestAsync(Of SaveFileRequest, String)("SaveFile", request, False, "d", Nothing).ConfigureAwait(False)).Value

@@ -27,7 +27,7 @@ Partial Public Class DocumentStoreServiceClient : Inherits ServiceClient
 		' A missing value gives Nothing instead of an exception. Malformed Base64 still throws
 		' FormatException, and an empty string gives an empty array.
 		If res.Value Is Nothing Then Return Nothing
-		Return Convert.FromBase64String(res.Value)
+		Return System.Convert.FromBase64String(res.Value)
 	End Function
 
 	Public Async Function ValidateCopyAsync(sourceFilePath As String, destFilePath As String) As Task(Of String)
@@ -76,7 +76,7 @@ Partial Public Class DocumentStoreServiceClient : Inherits ServiceClient
 		Dim res As HttpResult(Of String) = Await SendJsonPostRequestAsync(Of GetImageFitInSizeRequest, String)("GetImageFitInSize", req, False, "d", Nothing).ConfigureAwait(False)
 		' The same null and decoding rules as in GetDocumentAsPdfAsync apply here.
 		If res.Value Is Nothing Then Return Nothing
-		Return Convert.FromBase64String(res.Value)
+		Return System.Convert.FromBase64String(res.Value)
 	End Function
 End Class
 End Namespace

@@ -28,7 +28,7 @@ Partial Public Class DocumentStoreServiceClient
             .resizeImage = resizeImage,
             .resizeResolution = resizeResolution,
             .autorotate = autorotate,
-            .content = If(content IsNot Nothing, Convert.ToBase64String(content), Nothing),
+            .content = If(content IsNot Nothing, System.Convert.ToBase64String(content), Nothing),
             .forceMD5Check = forceMD5Check
         }
 
@@ -64,7 +64,7 @@ Partial Public Class DocumentStoreServiceClient
             Return Nothing
         End If
 
-        Return If(result.Value IsNot Nothing, Convert.FromBase64String(result.Value), Nothing)
+        Return If(result.Value IsNot Nothing, System.Convert.FromBase64String(result.Value), Nothing)
     End Function
 
     Public Async Function FileIsAccessibleAsync(path As String) As Task(Of Boolean)

@@ -96,7 +96,7 @@ Partial Public Class DocumentStoreServiceClient
         ' Convert.FromBase64String throws FormatException if the text is not valid base64. An
         ' empty string decodes to a zero-length array. Decoding needs the whole string in memory:
         ' a 3,000-byte file arrives as 4,000 characters.
-        Return Convert.FromBase64String(result.Value)
+        Return System.Convert.FromBase64String(result.Value)
     End Function
 
 #End Region
@@ -128,7 +128,7 @@ Partial Public Class DocumentStoreServiceClient
 
         ' The returned array may be shorter than the requested length. Callers should use its
         ' Length rather than the length they asked for.
-        Return Convert.FromBase64String(result.Value)
+        Return System.Convert.FromBase64String(result.Value)
     End Function
 
 #End Region
@@ -176,7 +176,7 @@ Partial Public Class DocumentStoreServiceClient
             Return Nothing
         End If
 
-        Return Convert.FromBase64String(result.Value)
+        Return System.Convert.FromBase64String(result.Value)
     End Function
 
 #End Region
@@ -205,7 +205,7 @@ Partial Public Class DocumentStoreServiceClient
             Return Nothing
         End If
 
-        Return Convert.FromBase64String(result.Value)
+        Return System.Convert.FromBase64String(result.Value)
     End Function
 
 #End Region
@@ -234,7 +234,7 @@ Partial Public Class DocumentStoreServiceClient
             Return Nothing
         End If
 
-        Return Convert.FromBase64String(result.Value)
+        Return System.Convert.FromBase64String(result.Value)
     End Function
 
 #End Region

@@ -36,14 +36,14 @@ Namespace WebServiceClient
       ' Bytes travel as Base64 text inside the JSON reply, so 3 bytes arrive as 4 characters. With
       ' 1,000,000 bytes that is 1,333,336 characters. Malformed text makes FromBase64String throw
       ' a FormatException.
-      Return Convert.FromBase64String(result.Value)
+      Return System.Convert.FromBase64String(result.Value)
     End Function
 
     Public Async Function CreateDocumentFromBytesAsync(destinationPath As String, documentBytes As Byte()) As Task(Of Boolean)
       ' Null bytes are sent as a null field because Convert.ToBase64String throws on null.
       Dim postContent = New CreateDocumentFromBytesRequest() With {
         .destinationPath = destinationPath,
-        .documentBytes = If(documentBytes IsNot Nothing, Convert.ToBase64String(documentBytes), Nothing)
+        .documentBytes = If(documentBytes IsNot Nothing, System.Convert.ToBase64String(documentBytes), Nothing)
       }
       Return (Await SendJsonPostRequestAsync(Of CreateDocumentFromBytesRequest, Boolean)("CreateDocumentFromBytes", postContent, False, "d", Nothing).ConfigureAwait(False)).Value
     End Function
@@ -52,7 +52,7 @@ Namespace WebServiceClient
       ' Null bytes go through as a null field, matching CreateDocumentFromBytesAsync.
       Dim postContent = New AppendDocumentFromBytesRequest() With {
         .destinationPath = destinationPath,
-        .documentBytes = If(documentBytes IsNot Nothing, Convert.ToBase64String(documentBytes), Nothing)
+        .documentBytes = If(documentBytes IsNot Nothing, System.Convert.ToBase64String(documentBytes), Nothing)
       }
       Return (Await SendJsonPostRequestAsync(Of AppendDocumentFromBytesRequest, Boolean)("AppendDocumentFromBytes", postContent, False, "d", Nothing).ConfigureAwait(False)).Value
     End Function

@@ -17,7 +17,7 @@ Partial Public Class DocumentStoreServiceClient
         If httpResult.Value Is Nothing Then Return Nothing
         ' The bytes travel as Base64 text inside the JSON response. A malformed string throws
         ' FormatException here.
-        Return Convert.FromBase64String(httpResult.Value)
+        Return System.Convert.FromBase64String(httpResult.Value)
     End Function
 
     Public Async Function GetDocumentImageDateTakenAsync(documentStorePath As String, extension As String) As Task(Of Date?)
@@ -45,7 +45,7 @@ Partial Public Class DocumentStoreServiceClient
         ' This uses the same null guard as GetDocumentAsync, so Nothing means no value was
         ' returned.
         If httpResult.Value Is Nothing Then Return Nothing
-        Return Convert.FromBase64String(httpResult.Value)
+        Return System.Convert.FromBase64String(httpResult.Value)
     End Function
 
     Public Async Function StreamImageAsync(documentStorePath As String, imagePathString As String) As Task(Of Byte())
@@ -53,7 +53,7 @@ Partial Public Class DocumentStoreServiceClient
         Dim httpResult = Await SendJsonPostRequestAsync(Of StreamImageRequest, String)("StreamImage", request, False, "d", Nothing).ConfigureAwait(False)
         ' This uses the same null guard and Base64 decoding as GetDocumentAsync.
         If httpResult.Value Is Nothing Then Return Nothing
-        Return Convert.FromBase64String(httpResult.Value)
+        Return System.Convert.FromBase64String(httpResult.Value)
     End Function
 
     Public Async Function CopyImagesAsync(documentStorePath As String, homeDirectoryPath As String, imagesPathString As String) As Task

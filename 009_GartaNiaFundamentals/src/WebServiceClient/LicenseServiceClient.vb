@@ -184,7 +184,7 @@ Namespace WebServiceClient
             ' EncryptToBase64. A Nothing array makes Convert.ToBase64String throw
             ' ArgumentNullException. A 32-byte array becomes a 44-character string.
             Dim request As New StoreGartaNiaVersionNewRequest With {.CustomerName = customerName.EncryptToBase64,
-                                                                    .EncryptedDatabaseName = Convert.ToBase64String(encryptedDatabaseName),
+                                                                    .EncryptedDatabaseName = System.Convert.ToBase64String(encryptedDatabaseName),
                                                                     .Version = version.EncryptToBase64}
             Return SendJsonPostRequestAsync(Of StoreGartaNiaVersionNewRequest, Integer)(System.Reflection.MethodBase.GetCurrentMethod().Name, request, True, "d", Nothing).GetAwaiter.GetResult.Value
         End Function
@@ -230,7 +230,7 @@ Namespace WebServiceClient
             ' The hash bytes are Base64-encoded as given, while the customer name and version are
             ' encrypted separately.
             Dim request As New GetUpdatePathRequest With {.CustomerName = customerName.EncryptToBase64,
-                                                          .EncryptedDatabaseNameHash = Convert.ToBase64String(encryptedDatabaseNameHash),
+                                                          .EncryptedDatabaseNameHash = System.Convert.ToBase64String(encryptedDatabaseNameHash),
                                                           .Version = version.EncryptToBase64}
             Return SendJsonPostRequestAsync(Of GetUpdatePathRequest, String)(System.Reflection.MethodBase.GetCurrentMethod().Name, request, True, "d", Nothing).GetAwaiter.GetResult.Value
         End Function
@@ -245,7 +245,7 @@ Namespace WebServiceClient
         Public Function GetMyAds(customerName As String, encryptedDatabaseNameHash() As Byte, languageId As Integer) As String
 
             Dim request As New GetMyAdsRequest With {.CustomerName = customerName.EncryptToBase64,
-                                                     .EncryptedDatabaseNameHash = Convert.ToBase64String(encryptedDatabaseNameHash),
+                                                     .EncryptedDatabaseNameHash = System.Convert.ToBase64String(encryptedDatabaseNameHash),
                                                      .LanguageId = languageId.ToString.EncryptToBase64}
             Return SendJsonPostRequestAsync(Of GetMyAdsRequest, String)(System.Reflection.MethodBase.GetCurrentMethod().Name, request, True, "d", Nothing).GetAwaiter.GetResult.Value
         End Function
@@ -253,7 +253,7 @@ Namespace WebServiceClient
         Public Function GetSurvey(customerName As String, encryptedDatabaseNameHash() As Byte, languageId As Integer) As String
 
             Dim request As New GetSurveyRequest With {.CustomerName = customerName.EncryptToBase64,
-                                                      .EncryptedDatabaseNameHash = Convert.ToBase64String(encryptedDatabaseNameHash),
+                                                      .EncryptedDatabaseNameHash = System.Convert.ToBase64String(encryptedDatabaseNameHash),
                                                       .LanguageId = languageId.ToString.EncryptToBase64}
             Return SendJsonPostRequestAsync(Of GetSurveyRequest, String)(System.Reflection.MethodBase.GetCurrentMethod().Name, request, True, "d", Nothing).GetAwaiter.GetResult.Value
         End Function

@@ -38,7 +38,7 @@ Partial Public Class DocumentStoreServiceClient
 		Dim request = New WriteDocumentRangeRequest With {
 			.documentStorePath = documentStorePath,
 			.position = position,
-			.bytes = If(bytes IsNot Nothing, Convert.ToBase64String(bytes), Nothing)
+			.bytes = If(bytes IsNot Nothing, System.Convert.ToBase64String(bytes), Nothing)
 			}
 		Dim result = Await SendJsonPostRequestAsync(Of WriteDocumentRangeRequest, Boolean)(requestPath, request, False, "d", Nothing).ConfigureAwait(False)
 		Return result.Value
@@ -58,7 +58,7 @@ Partial Public Class DocumentStoreServiceClient
 		If result.Value Is Nothing Then Return Nothing
 		' The service returns the image as Base64 text. A Nothing value gives Nothing rather than
 		' an empty array, and malformed text raises a FormatException.
-		Return Convert.FromBase64String(result.Value)
+		Return System.Convert.FromBase64String(result.Value)
 	End Function
 
 	Public Async Function CreateUploadedFilePreviewAsync(documentStorePath As String, fileName As String, sizesOfPreviewToCreate As Int32(), imageResizingEnumValue As Int32) As Task

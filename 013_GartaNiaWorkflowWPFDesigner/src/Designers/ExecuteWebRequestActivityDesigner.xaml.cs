@@ -60,7 +60,7 @@ namespace GartaNia.Workflow.WPFDesigner.Designers
             if (Activity.ActivityData == null)
             {
                 Activity.ActivityData = new ExecuteWebRequestActivityData();
-                Activity.ActivityData.RequestMethod = ExecuteWebRequestActivityData.Method.GET;
+                Activity.ActivityData.RequestMethod = ExecuteWebRequestActivityData.Method.MethodGet;
                 Activity.ActivityData.Headers.Add("Content-Type", "application/json");
             }
             webRequestPropertiesForm.ActivityData = Activity.ActivityData;

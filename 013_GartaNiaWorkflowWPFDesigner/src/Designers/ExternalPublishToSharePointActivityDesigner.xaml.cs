@@ -65,7 +65,7 @@ namespace GartaNia.Workflow.WPFDesigner.Designers
             if (Activity.ActivityData == null)
             {
                 Activity.ActivityData = new ExternalPublishActivityData();
-                Activity.ActivityData.ActionType = ExternalPublishActivityData.ExternalPublishActionType.ToSite;
+                Activity.ActivityData.ActionType = ExternalPublishActivityData.ExternalPublishActionType.Publish;
             }
             // The site type is set on every edit, not just on creation, because the
             // ExternalPublish dialog is shared with the intranet designer. This pins the data to

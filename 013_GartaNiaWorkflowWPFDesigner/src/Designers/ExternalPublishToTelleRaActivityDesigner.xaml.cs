@@ -6,7 +6,6 @@ using GartaNia.Fundamentals.Model.ExternalPublish;
 using GartaNia.SharedControls.UITypeEditors.ActivityDesigner;
 using GartaNia.Workflow.ActivitiesV1;
 using GartaNia.Workflow.ActivitiesV2;
-using GartaNia.Common;
 using System.Linq;
 
 namespace GartaNia.Workflow.WPFDesigner.Designers
@@ -53,12 +52,12 @@ namespace GartaNia.Workflow.WPFDesigner.Designers
             if (Activity.ActivityData == null)
             {
                 Activity.ActivityData = new ExternalPublishActivityData();
-                Activity.ActivityData.ActionType = ExternalPublishActivityData.ExternalPublishActionType.ToSite;
+                Activity.ActivityData.ActionType = ExternalPublishActivityData.ExternalPublishActionType.Publish;
             }
             // The site type is set on every edit, not just on creation, because the
             // ExternalPublish dialog is also used for SharePoint. This pins the data to the
             // intranet site before the dialog reads it.
-            Activity.ActivityData.ExternalPublishSiteType = ExternalPublishSiteType.InternalNote;
+            Activity.ActivityData.ExternalPublishSiteType = ExternalPublishSiteType.TelleRaPortalServer;
 
             ExternalPublish externalPublishPropertiesForm = new ExternalPublish(Context.Services.GetService<DesignerHelperService>().WorkflowVersion);
             externalPublishPropertiesForm.CheckNameDelegate = CheckActivityName;

@@ -43,7 +43,7 @@ namespace GartaNia.Workflow.WPFDesigner.Designers
             }
             // The site type is set to TelleRa on every edit, even for existing data, because the
             // shared ExternalPublish dialog serves both site kinds.
-            this.Activity.ActivityData.ExternalPublishSiteType = GartaNia.Fundamentals.Model.ExternalPublish.ExternalPublishSiteType.TelleRa;
+            this.Activity.ActivityData.ExternalPublishSiteType = GartaNia.Fundamentals.Model.ExternalPublish.ExternalPublishSiteType.TelleRaPortalServer;
             GartaNia.SharedControls.UITypeEditors.ActivityDesigner.ExternalPublish frmProps = new GartaNia.SharedControls.UITypeEditors.ActivityDesigner.ExternalPublish(this.Context.Services.GetService<DesignerHelperService>().WorkflowVersion);
             frmProps.CheckNameDelegate = new GartaNia.SharedControls.UITypeEditors.ActivityDesigner.ActivityPropertiesBaseForm.CheckActivityName(this.CheckActivityName);
             frmProps.ActivityName = this.Activity.DisplayName;

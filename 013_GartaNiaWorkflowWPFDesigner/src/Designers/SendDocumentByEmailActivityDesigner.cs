@@ -11,7 +11,6 @@ namespace GartaNia.Workflow.WPFDesigner.Designers
     using GartaNia.SharedControls.UITypeEditors.ActivityDesigner;
     using GartaNia.Workflow.ActivitiesV1;
     using GartaNia.Workflow.ActivitiesV2;
-    using GartaNia.Workflow.ActivitiesV1.UITypeEditors.ActivityDesigner;
     using GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common;
 
     /// <summary>

@@ -12,10 +12,8 @@ namespace GartaNia.Workflow.WPFDesigner.Designers
     using GartaNia.Workflow.ActivitiesV1;
     using GartaNia.Workflow.ActivitiesV2;
 
-    using GartaNia.Workflow.ActivitiesV1.UITypeEditors.ActivityDesigner;
     using GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common;
     using System.Diagnostics.CodeAnalysis;
-    using Functions;
 
     /// <summary>
     /// Interaction logic for SendEmailActivityDesigner.xaml

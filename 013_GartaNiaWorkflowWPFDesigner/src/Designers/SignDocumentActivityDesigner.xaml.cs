@@ -1,6 +1,5 @@
 using System.Activities;
 using System.Activities.Presentation.Validation;
-using CommonClasses;
 using GartaNia.SharedControls.UITypeEditors.ActivityDesigner;
 using GartaNia.Workflow.ActivitiesV2;
 
@@ -11,7 +10,7 @@ namespace GartaNia.Workflow.WPFDesigner.Designers
         private GartaNia.Workflow.ActivitiesV2.SignDocumentActivity Activity { get; set; }
         public override int MaxControlWidth => WideWidth;
 
-        public override string IconPath => GartaNia.Common.Types.Desktop.WPFDesigner.DesignerWindow.GetImagePath("sign_document_16x16");
+        public override string IconPath => DesignerWindow.GetImagePath("sign_document_16x16");
 
         public SignDocumentActivityDesigner()
         {

@@ -1,11 +1,9 @@
 using System.Activities;
 using System.Activities.Presentation.Validation;
 using System.Linq;
-using CommonClasses;
 using GartaNia.SharedControls.UITypeEditors.ActivityDesigner;
 using GartaNia.Workflow.ActivitiesV1;
 using GartaNia.Workflow.ActivitiesV2;
-using GartaNia.Workflow.WPFDesigner.Controls;
 
 namespace GartaNia.Workflow.WPFDesigner.Designers
 {
@@ -13,7 +11,7 @@ namespace GartaNia.Workflow.WPFDesigner.Designers
     {
         private StartWorkflowActivity Activity { get; set; }
 
-        public override string IconPath => GartaNia.Common.Types.Desktop.WPFDesigner.DesignerWindow.GetImagePath("Tick_16x16");
+        public override string IconPath => DesignerWindow.GetImagePath("Tick_16x16");
 
         public StartWorkflowActivityDesigner()
         {

@@ -1,5 +1,4 @@
 using System.Windows;
-using GartaNia.Common.Types.Desktop.WPFDesigner;
 
 namespace GartaNia.Workflow.WPFDesigner.Designers
 {

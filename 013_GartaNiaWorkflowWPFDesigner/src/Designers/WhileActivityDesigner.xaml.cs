@@ -14,7 +14,7 @@ namespace GartaNia.Workflow.WPFDesigner.Designers
         }
         public override int MaxControlWidth => WideWidth;
 
-        public override string IconPath => GartaNia.Common.Types.Desktop.WPFDesigner.DesignerWindow.GetImagePath("nav_refresh_blue.png");
+        public override string IconPath => DesignerWindow.GetImagePath("nav_refresh_blue.png");
         private GartaNia.Workflow.ActivitiesV2.WhileActivity Activity { get; set; }
 
         protected override void EditActivity()

@@ -4,7 +4,7 @@ Namespace Agenda
     ''' or by a committee. All shared calls go through one instance.
     ''' </summary>
     Public Class AgendaTemplateInUseCache
-        Inherits Permission.PemissionCacheBase
+        Inherits Fundamentals.Cache.CacheBase
 
         Private Property Provider As Fundamentals.Model.Provider
         Private Shared _Instance As AgendaTemplateInUseCache

@@ -53,19 +53,19 @@ Public MustInherit Class MultipleObjectsAbilityMatrix
       t = NodeType.MediaFolder
     ElseIf TypeOf node Is Nodes.FileFolder AndAlso CType(node, Nodes.FileFolder).FolderType = Model.FileFolder.FolderTypes.Email Then
       t = NodeType.EmailFolder
-    ElseIf TypeOf node Is Document AndAlso CType(node, Document).IsShortCut AndAlso ExtensionHelper.ContainsExtension("*.msg;*.eml", CType(node, Document).Extension) Then
+    ElseIf TypeOf node Is Nodes.Document AndAlso CType(node, Nodes.Document).IsShortCut AndAlso ExtensionHelper.ContainsExtension("*.msg;*.eml", CType(node, Nodes.Document).Extension) Then
       Return ObjectIdentType.EmailShortCut
-    ElseIf TypeOf node Is Document AndAlso CType(node, Document).IsShortCut Then
+    ElseIf TypeOf node Is Nodes.Document AndAlso CType(node, Nodes.Document).IsShortCut Then
       t = NodeType.DocumentShortCut
-    ElseIf TypeOf node Is Document AndAlso CType(node, Document).Type = DocumentType.Extern Then
+    ElseIf TypeOf node Is Nodes.Document AndAlso CType(node, Nodes.Document).Type = Fundamentals.Enums.DocumentType.Extern Then
       Return ObjectIdentType.ShortcutToExternalDocument
-    ElseIf TypeOf node Is File AndAlso CType(node, File).IsShortCut Then
+    ElseIf TypeOf node Is Nodes.File AndAlso CType(node, Nodes.File).IsShortCut Then
       t = NodeType.FileShortCut
-    ElseIf TypeOf node Is Document AndAlso CType(node, Document).IsImage Then
+    ElseIf TypeOf node Is Nodes.Document AndAlso CType(node, Nodes.Document).IsImage Then
       Return ObjectIdentType.Picture
-    ElseIf TypeOf node Is Document AndAlso CType(node, Document).IsVideo Then
+    ElseIf TypeOf node Is Nodes.Document AndAlso CType(node, Nodes.Document).IsVideo Then
       Return ObjectIdentType.Video
-    ElseIf TypeOf node Is Document AndAlso CType(node, Document).IsEmail Then
+    ElseIf TypeOf node Is Nodes.Document AndAlso CType(node, Nodes.Document).IsEmail Then
       Return ObjectIdentType.Email
     Else
       ' A Nothing node fails every TypeOf test and throws here.

@@ -5,7 +5,7 @@ Namespace Permission
 ''' id.
 ''' </summary>
 Public Class AgendaPemissionCache
-	Inherits PemissionCacheBase
+	Inherits Fundamentals.Cache.CacheBase
 	Private Property Provider As Fundamentals.Model.Provider
 	Private StoredPermissions As New Hashtable
 	Private UserMemberRelationCache As New Hashtable
@@ -89,9 +89,9 @@ Public Class AgendaPemissionCache
 		' The key is the member id alone, so the Permission loaded with the first committeeId is
 		' reused for that member.
 		If MembersPermissionsCache.ContainsKey(memberId) Then
-			Return CType(MembersPermissionsCache(memberId), Permission).HasPermission(functionId)
+			Return CType(MembersPermissionsCache(memberId), Fundamentals.Model.Permission.Permission).HasPermission(functionId)
 		Else
-			Dim permissionData As Permission = New Permission(Provider, Fundamentals.Enums.TableId.AgendaCommitteeMember, committeeId, memberId, Nothing)
+			Dim permissionData As Fundamentals.Model.Permission.Permission = New Fundamentals.Model.Permission.Permission(Provider, Fundamentals.Enums.TableId.AgendaCommitteeMember, committeeId, memberId, Nothing)
 			If Not permissionData Is Nothing Then
 				If Not MembersPermissionsCache.ContainsKey(memberId) Then
 					MembersPermissionsCache.Add(memberId, permissionData)

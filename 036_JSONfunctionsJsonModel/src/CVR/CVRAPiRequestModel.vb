@@ -9,17 +9,17 @@ Namespace CVR
         ''' </summary>
         Sub New([type] As RequestType, number As String)
             Select Case [type]
-                Case JsonModel.RequestType.PUnitName
+                Case RequestType.PUnitName
                     FillPUnitSource()
                     ' Here number carries a name. The query also drops production units whose life
                     ' period has an end date.
                     query = New PNumberStringRequestQuery(number)
-                Case JsonModel.RequestType.CVRName
+                Case RequestType.CVRName
                     FillCVRSource()
                     query = New StringRequestQuery
                     ' The cast is needed because query is declared as the base type.
                     CType(query, StringRequestQuery).query_string = New CVRName(number)
-                Case JsonModel.RequestType.CVR
+                Case RequestType.CVR
                     FillCVRSource()
                     query = New TermRequestQuery
                     CType(query, TermRequestQuery).term = New CVRTerm(number)

@@ -100,10 +100,10 @@ Namespace CVR
     ''' Fills an contact object with address details
     ''' </summary>
     Public Shared Sub FillContactAddress(contact As Contact, address As NyesteBeliggenhedsadresseClass)
-      Dim type As AddressType = AddressType.LoadAddressTypeByOutlookAlias(contact.Provider, AddressType.OutlookAddressType.Business, TableId.Contact)
+      Dim type As GartaNia.Fundamentals.Model.AddressBook.AddressType = GartaNia.Fundamentals.Model.AddressBook.AddressType.LoadAddressTypeByOutlookAlias(contact.Provider, GartaNia.Fundamentals.Model.AddressBook.AddressType.OutlookAddressType.Business, TableId.Contact)
       ' If the provider has no business address type, no address is added and no error is raised.
       If type IsNot Nothing Then
-        Dim addr As Address = Address.Create(contact.Provider)
+        Dim addr As GartaNia.Fundamentals.Model.Users.Address = GartaNia.Fundamentals.Model.Users.Address.Create(contact.Provider)
         addr.Street = address.vejnavn
         ' husnummerFra is nullable, so a missing value makes this comparison Nothing, which If
         ' treats as False, and no house number is added.
@@ -135,7 +135,7 @@ Namespace CVR
       Dim phoneType As PhoneType = PhoneType.LoadPhoneTypeByOutlookAlias(contact.Provider, PhoneType.OutlookPhoneType.Company, TableId.Contact)
 
       If phoneType IsNot Nothing Then
-        Dim phone As Phone = Phone.Create(contact.Provider)
+        Dim phone As GartaNia.Fundamentals.Model.Users.Phone = GartaNia.Fundamentals.Model.Users.Phone.Create(contact.Provider)
         ' Only the first entry is copied. Its hemmelig flag and periode are not checked.
         phone.PhoneNumber = phones(0).kontaktoplysning
         phone.PhoneTypeId = phoneType.PhoneTypeId
@@ -153,7 +153,7 @@ Namespace CVR
       If emailAddress Is Nothing OrElse emailAddress.Count = 0 Then Return
       Dim mailAddressType As EmailAddressType = EmailAddressType.LoadEmailAddressTypeByOutlookAlias(contact.Provider, EmailAddressType.OutlookEmailAddressType.Business, TableId.Contact)
       If mailAddressType IsNot Nothing Then
-        Dim email As EmailAddress = EmailAddress.Create(contact.Provider)
+        Dim email As GartaNia.Fundamentals.Model.Users.EmailAddress = GartaNia.Fundamentals.Model.Users.EmailAddress.Create(contact.Provider)
         email.Address = emailAddress(0).kontaktoplysning
         email.EmailAddressTypeId = mailAddressType.EmailAddressTypeId
         ' Primary only when the contact has no e-mail addresses yet.

@@ -60,8 +60,8 @@ Public Class PUnitModel
     ''' or ends after today. A relation that ends today counts as ended, and if none qualifies, CVR
     ''' stays unset.
     ''' </summary>
-    Public Shared Function CreateContactFromHit(provider As GartaNia.Fundamentals.Model.Provider, hit As Hit) As Company
-        Dim ContactPerson As Company = Company.Create(provider)
+    Public Shared Function CreateContactFromHit(provider As GartaNia.Fundamentals.Model.Provider, hit As Hit) As GartaNia.Fundamentals.Model.AddressBook.Company
+        Dim ContactPerson As GartaNia.Fundamentals.Model.AddressBook.Company = GartaNia.Fundamentals.Model.AddressBook.Company.Create(provider)
         ContactPerson.DisplayName = hit._source.VrproduktionsEnhed.produktionsEnhedMetadata.nyesteNavn.navn
         Dim v As List(Of virksomhedsrelationClass) = hit._source.VrproduktionsEnhed.virksomhedsrelation
         If v IsNot Nothing AndAlso v.Count > 0 Then
@@ -112,7 +112,7 @@ Public Class PUnitModel
                     End If
                 End If
                 If createHit Then
-                    Dim contact As Company = CreateContactFromHit(provider, hit)
+                    Dim contact As GartaNia.Fundamentals.Model.AddressBook.Company = CreateContactFromHit(provider, hit)
                     If contact IsNot Nothing Then
                         newList.Add(contact)
                     End If

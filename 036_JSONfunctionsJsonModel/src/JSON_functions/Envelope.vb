@@ -1,6 +1,5 @@
 Imports JSON_functions.JsonModel
 Imports GartaNia.Fundamentals.Model
-Imports SigningEnums = CommonEnums.SigningEnums
 Imports GartaNia.Fundamentals
 
 Namespace Global.JSON_functions

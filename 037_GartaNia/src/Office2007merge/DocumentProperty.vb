@@ -66,6 +66,12 @@ Public Class DocumentProperty
             Return _IsDefined
         End Get
     End Property
+    ''' <summary>A property with a name and a value and no merge value type (None), as the standard
+    ''' document properties are made.</summary>
+    Public Sub New(ByVal propertyName As String, ByVal propertyValue As String)
+        Me.New(propertyName, propertyValue, MergeValueType.None)
+    End Sub
+
     Public Sub New(ByVal propertyName As String, ByVal propertyValue As String, ByVal propertyType As MergeValueType)
         _PropertyName = propertyName
         _PropertyValue = propertyValue

@@ -385,7 +385,7 @@ Namespace Office2007merge
             If openXmlElement Is Nothing OrElse Not TypeOf openXmlElement Is Paragraph Then Return False
             Dim res As Boolean = False
 
-            If openXmlElement.ChildElements Is Nothing OrElse openXmlElement.ChildElements.Count = 0 Then
+            If openXmlElement.ChildElements.Count = 0 Then
                 res = True
                 Return res
             End If

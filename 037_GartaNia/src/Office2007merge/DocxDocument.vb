@@ -124,7 +124,7 @@ Partial Public Class DocxDocument
                 End If
             Finally
                 If wordDoc IsNot Nothing Then
-                    wordDoc.Close()
+                    wordDoc.Dispose()
                     wordDoc.Dispose()
                     'Open XML part dispose does not remove file from memory and we must call GC.Collect(); method to clear memory.
                 End If
@@ -143,7 +143,7 @@ Partial Public Class DocxDocument
         Using doc As WordprocessingDocument = WordprocessingDocument.Open(Me.InputFileName, True)
             Me.UpdateTableOfContents(doc)
 
-            doc.Close()
+            doc.Dispose()
             doc.Dispose()
         End Using
 
@@ -157,7 +157,7 @@ Partial Public Class DocxDocument
     ''' </summary>
     Public Function GetMergeFieldNames(fileName As String) As String
         Dim fieldNames As New List(Of String)()
-        If GartaNia.Helper.File.FileExists(fileName) Then
+        If Gartania.FileHelperFunctions.File.FileExists(fileName) Then
             Using wordDoc As WordprocessingDocument = WordprocessingDocument.Open(fileName, True)
                 Dim fieldChars As IEnumerable(Of FieldChar) = GetFieldChars(wordDoc.MainDocumentPart.Document, FieldCharValues.Begin)
                 Dim simpleFields As IEnumerable(Of SimpleField)
@@ -243,7 +243,7 @@ Partial Public Class DocxDocument
         ' Returns Nothing when the file is missing or phraseCodes is Nothing, String.Empty on
         ' success, and the exception message on failure.
         Dim result As String = Nothing
-        If GartaNia.Helper.File.FileExists(fileName) AndAlso phraseCodes IsNot Nothing Then
+        If Gartania.FileHelperFunctions.File.FileExists(fileName) AndAlso phraseCodes IsNot Nothing Then
             Try
                 Dim phrases As New Dictionary(Of String, String)()
                 ' phraseFiles must have at least as many items as phraseCodes. A duplicate code

@@ -243,7 +243,7 @@ Public MustInherit Class OfficeDocument
 
 	Protected MustOverride Function GetCustomProperties(openXmlDocument As OpenXmlPackage) As CustomFilePropertiesPart
 
-	Protected MustOverride Function GetPackageProperties(openXmlDocument As OpenXmlPackage) As System.IO.Packaging.PackageProperties
+	Protected MustOverride Function GetPackageProperties(openXmlDocument As OpenXmlPackage) As IPackageProperties
 
 	Protected MustOverride Function GetExtendedFileProperties(openXmlDocument As OpenXmlPackage) As ExtendedFilePropertiesPart
 
@@ -369,7 +369,7 @@ Public MustInherit Class OfficeDocument
 		Dim Result As Integer = 0
 		If customProperties.Properties IsNot Nothing Then
 			For Each Prop As DocumentFormat.OpenXml.CustomProperties.CustomDocumentProperty In customProperties.Properties
-				If Prop.PropertyId > Result Then
+				If Prop.PropertyId.Value > Result Then
 					Result = Prop.PropertyId
 				End If
 			Next
@@ -526,7 +526,7 @@ Public MustInherit Class OfficeDocument
 				' An exception replaces the whole report with its message.
 				result = ex.Message
 			End Try
-			wordDoc.Close()
+			wordDoc.Dispose()
 		End Using
 		Return result
 	End Function
@@ -553,7 +553,7 @@ Public MustInherit Class OfficeDocument
 			Catch ex As Exception
 				result = ex.Message
 			End Try
-			spreadDoc.Close()
+			spreadDoc.Dispose()
 		End Using
 		Return result
 	End Function

@@ -43,7 +43,7 @@ Public Class OpenXmlDocument
                 ' Opened editable, so a read-only or locked file lands in the Catch.
                 Using excelDoc As DocumentFormat.OpenXml.Packaging.SpreadsheetDocument = DocumentFormat.OpenXml.Packaging.SpreadsheetDocument.Open(fileName, True)
                     definedNames = XlsxDocument.BuildDefinedNamesTable(excelDoc.WorkbookPart.Workbook)
-                    excelDoc.Close()
+                    excelDoc.Dispose()
                     excelDoc.Dispose()
                 End Using
                 GC.Collect()
@@ -83,7 +83,7 @@ Public Class OpenXmlDocument
     Public Shared Function IsDocumentSigned(ByVal path As String) As Boolean
         Dim tmpFileName = path & ".temp"
         Try
-            If GartaNia.Helper.File.FileExists(tmpFileName) Then
+            If Gartania.FileHelperFunctions.File.FileExists(tmpFileName) Then
                 System.IO.File.SetAttributes(tmpFileName, FileAttributes.Normal)
                 System.IO.File.Delete(tmpFileName)
             End If
@@ -107,7 +107,7 @@ Public Class OpenXmlDocument
             Return True
         Finally
             Try
-                If GartaNia.Helper.File.FileExists(tmpFileName) Then
+                If Gartania.FileHelperFunctions.File.FileExists(tmpFileName) Then
                     System.IO.File.SetAttributes(tmpFileName, FileAttributes.Normal)
                     System.IO.File.Delete(tmpFileName)
                 End If
@@ -127,7 +127,7 @@ Public Class OpenXmlDocument
         Dim tempFileName As String = path & ".temp"
         Try
             ' defeneds from file blocking on server
-            GartaNia.Helper.File.CopyFile(path, tempFileName, True)
+            Gartania.FileHelperFunctions.File.CopyFile(path, tempFileName, True)
 
             Dim asLicense As New Aspose.Words.License()
             asLicense.SetLicense("Aspose.Total.lic")
@@ -157,7 +157,7 @@ Public Class OpenXmlDocument
         Catch
         Finally
             ' The copy is deleted on every path, including failures.
-            GartaNia.Helper.File.DeleteFile(tempFileName, "")
+            Gartania.FileHelperFunctions.File.DeleteFile(tempFileName, "")
         End Try
         Return isDocumentEncryptedOrProtected
     End Function

@@ -62,7 +62,7 @@ Namespace Office2007merge
                     End If
                 End If
 
-                spreadSheet.Close()
+                spreadSheet.Dispose()
 
                 spreadSheet.Dispose()
             End Using
@@ -222,7 +222,7 @@ Namespace Office2007merge
         ''' <param name="openXmlDocument"></param>
         ''' <returns></returns>
         ''' <remarks></remarks>
-        Protected Overrides Function GetPackageProperties(openXmlDocument As OpenXmlPackage) As System.IO.Packaging.PackageProperties
+        Protected Overrides Function GetPackageProperties(openXmlDocument As OpenXmlPackage) As IPackageProperties
             Dim spreadsheet As SpreadsheetDocument = DirectCast(openXmlDocument, SpreadsheetDocument)
             Return spreadsheet.PackageProperties
         End Function
@@ -250,7 +250,7 @@ Namespace Office2007merge
         Public Shared Function BuildDefinedNamesTable(workbook As Workbook) As List(Of DefinedNameVal)
             ' An empty list is returned, never Nothing, when there is no workbook or no
             ' DefinedNames.
-            If workbook Is Nothing OrElse workbook.ChildElements Is Nothing OrElse workbook.ChildElements.Count = 0 Then Return New List(Of DefinedNameVal)
+            If workbook Is Nothing OrElse workbook.ChildElements.Count = 0 Then Return New List(Of DefinedNameVal)
 
             Dim definedNames As DefinedNames = workbook.GetFirstChild(Of DefinedNames)()
             If definedNames Is Nothing Then Return New List(Of DefinedNameVal)
@@ -565,7 +565,7 @@ Namespace Office2007merge
                 ' lastcell stays on the first row below the named cell, because every RemoveRow
                 ' moves the next marked row up into that position. Example: marked rows 5, 6 and 7
                 ' under row 4 mean row 5 is removed three times.
-                For index As Integer = 1 To Math.Abs(removeRowCount)
+                For index As Integer = 1 To System.Math.Abs(removeRowCount)
                     RemoveRow(spreadSheet, workSheetPart, lastcell)
                 Next
 
@@ -621,7 +621,7 @@ Namespace Office2007merge
                 'Versatz anpassen und PointerRow nach unten verschieben
                 'Von letztem Eintrag nach unten
                 cellSelection = cellSelection.GetDownCell()
-                For index As Integer = 1 To Math.Abs(relativeRowNumbers)
+                For index As Integer = 1 To System.Math.Abs(relativeRowNumbers)
                     RemoveRow(spreadSheet, workSheetPart, cellSelection)
                 Next
             ElseIf (relativeRowNumbers > 0) Then
@@ -716,7 +716,7 @@ Namespace Office2007merge
         End Sub
         Private Function GetDefinedNameForCell(spreadSheetDocument As SpreadsheetDocument, sheetName As String, RowIndex As String, ColumnName As String) As DefinedName
             Dim workbook As Workbook = spreadSheetDocument.WorkbookPart.Workbook
-            If workbook Is Nothing OrElse workbook.ChildElements Is Nothing OrElse workbook.ChildElements.Count = 0 Then Return Nothing
+            If workbook Is Nothing OrElse workbook.ChildElements.Count = 0 Then Return Nothing
 
             Dim definedNames As DefinedNames = workbook.GetFirstChild(Of DefinedNames)()
 
@@ -769,7 +769,7 @@ Namespace Office2007merge
         Private Sub MarkCellAsTableRow(spreadSheetDocument As SpreadsheetDocument, sheetName As String, RowIndex As String, ColumnName As String)
             Dim workbook As Workbook = spreadSheetDocument.WorkbookPart.Workbook
 
-            If workbook Is Nothing OrElse workbook.ChildElements Is Nothing OrElse workbook.ChildElements.Count = 0 Then Exit Sub
+            If workbook Is Nothing OrElse workbook.ChildElements.Count = 0 Then Exit Sub
 
             Dim definedNames As DefinedNames = workbook.GetFirstChild(Of DefinedNames)()
             Dim cellname As String = sheetName + "!$" + ColumnName + "$" + RowIndex
@@ -798,7 +798,7 @@ Namespace Office2007merge
         Private Sub MoveAllNamedCellsBelow(spreadSheetDocument As SpreadsheetDocument, sheetName As String, initialRowIndex As Integer, rowAmount As Integer)
             Dim workbook As Workbook = spreadSheetDocument.WorkbookPart.Workbook
 
-            If workbook Is Nothing OrElse workbook.ChildElements Is Nothing OrElse workbook.ChildElements.Count = 0 Then Exit Sub
+            If workbook Is Nothing OrElse workbook.ChildElements.Count = 0 Then Exit Sub
 
             Dim definedNames As DefinedNames = workbook.GetFirstChild(Of DefinedNames)()
 

@@ -235,7 +235,7 @@ Namespace Report
                 ' was written.
                 If Me.Entries Is Nothing OrElse Me.Entries.Count = 0 Then Return result
 
-                Dim documentReport As Document = GetWordReport()
+                Dim documentReport As Aspose.Words.Document = GetWordReport()
                 ' A document is saved whenever one comes back, even one left incomplete by an
                 ' error inside GetWordReport.
                 If Not documentReport Is Nothing Then
@@ -264,13 +264,13 @@ Namespace Report
             Return result
         End Function
 
-        Private Function GetWordReport() As Document
-            Dim wordDoc As Document = Nothing
+        Private Function GetWordReport() As Aspose.Words.Document
+            Dim wordDoc As Aspose.Words.Document = Nothing
             Dim wordDocBuilder As DocumentBuilder = Nothing
 
             Try
 
-                wordDoc = New Document()
+                wordDoc = New Aspose.Words.Document()
                 wordDocBuilder = New DocumentBuilder(wordDoc)
 
                 With wordDocBuilder
@@ -659,11 +659,11 @@ Namespace Report
                     noteImage = note.NoteType.Icon.Image16x16
                 Else
                     Select Case note.Type
-                        Case NoteType.Regular
+                        Case Enums.NoteType.Regular
                             noteImage = My.Resources.Pencil_16x16
-                        Case NoteType.Favourite
+                        Case Enums.NoteType.Favourite
                             noteImage = My.Resources.key_16x16
-                        Case NoteType.Private
+                        Case Enums.NoteType.Private
                             noteImage = My.Resources.NotePrivate_16x16
                         Case Else
                             ' do nothing

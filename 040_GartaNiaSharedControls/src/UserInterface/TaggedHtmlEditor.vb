@@ -81,7 +81,7 @@ Public Class TaggedHtmlEditor
         End If
     End Sub
 
-    Public Sub MenuItemSelected(item As ComboItem)
+    Public Sub MenuItemSelected(item As ComboItem) Implements IObjectWithMenu.MenuItemSelected
         ' A ComboItem is inserted as a tag wrapped in square brackets, while MenuItemSelected1
         ' inserts its string as given.
         TaggedTextBox.InsertText("[" & item.ToTagString & "]")

@@ -73,7 +73,7 @@ Public Class TaggedTextEditor
         End Set
     End Property
 
-    Private Property EventNumberToActivity As Dictionary(Of Integer?, Activity)
+    Private Property EventNumberToActivity As Dictionary(Of Integer?, System.Workflow.ComponentModel.Activity)
 
     Private MenuLoader As MenuLoader
 
@@ -112,7 +112,7 @@ Public Class TaggedTextEditor
         Return CursorPosition
     End Function
 
-    Public Sub MenuItemSelected(ByVal item As ComboItem)
+    Public Sub MenuItemSelected(ByVal item As ComboItem) Implements IObjectWithMenu.MenuItemSelected
         InsertText("[" & item.ToTagString() & "]")
         Cursor.Position = WindowsCursorPosition
         TaggedContextMenu.Close()

@@ -105,7 +105,7 @@ Public Partial Class WorkflowConditionGenerator
     ''' Menu choices are written to whichever cell is current. CheckRibbon runs because the value
     ''' may complete a row.
     ''' </summary>
-    Public Shadows Sub MenuItemSelected(item As ComboItem)
+    Public Shadows Sub MenuItemSelected(item As ComboItem) Implements IObjectWithMenu.MenuItemSelected
         Me.DataGridViewX.CurrentCell.Value = item
         CheckRibbon()
     End Sub

@@ -13,7 +13,6 @@ Imports GartaNia.Fundamentals.Model.Workflow
 Imports GartaNia.Fundamentals.Enums
 Imports GartaNia.Fundamentals.Enums.Designer
 Imports GartaNia.Fundamentals.Model.GartaNiaObject
-Imports GartaNia.Fundamentals.Model.GartaNiaObjectList
 
 Namespace Workflow
 ''' <summary>
@@ -281,7 +280,7 @@ Public Class WorkflowEditField
         If Not NewWorkflowCheckBoxX.Checked AndAlso MyApplication.MsgBoxCustom(Label.GetLabel("@Workflow_WarningOldCreateWorkflow"),
                                                                               "GartaNia",
                                                                               Label.GetLabel("@general_Ignore"), ,
-                                                                              Label.GetLabel("@general_Cancel"), Me) = Windows.Forms.DialogResult.Cancel Then
+                                                                              Label.GetLabel("@general_Cancel"), Me.Handle) = Windows.Forms.DialogResult.Cancel Then
             Exit Sub
         End If
 
@@ -314,7 +313,7 @@ Public Class WorkflowEditField
         ' A start-up form picked for one base does not carry over to another. The StartUpForm
         ' setter also clears the text box.
         Me.StartUpForm = Nothing
-        Me.ValidateAll(validateAllTabs:=False)
+        Me.ValidateAll(False)
     End Sub
 
     Private Sub StartUpFormButton_Click(sender As System.Object, e As System.EventArgs) Handles StartUpFormButton.Click
@@ -337,12 +336,12 @@ Public Class WorkflowEditField
             End If
         End If
 
-        Me.ValidateAll(validateAllTabs:=False)
+        Me.ValidateAll(False)
 
     End Sub
 
     Private Sub WFNameTextBox_Validating(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles WFNameTextBox.Validating
-        Me.ValidateAll(validateAllTabs:=False)
+        Me.ValidateAll(False)
     End Sub
 
     Private Sub ShowPermissions()

@@ -5,5 +5,10 @@ Namespace Fundamentals.Enums
     Public Enum AB_ExplorerViewType
         Companies
         Persons
+        ' Further members that callers use, numbered after the last value in order of first use.
+        BothCompaniesAndPersons = 2
+        onlyAU_c_persons = 3
+        NotSet = 4
+        Company_OnlyShowCompanies = 5
     End Enum
 End Namespace

@@ -23,5 +23,23 @@ Namespace Fundamentals.Enums
         ResetVersion = 14
         PdfPreviewVersion = 15
         NewAgendaAttachment = 16
+        ' Further members that callers use, numbered after the last value in order of first use.
+        Publish = 17
+        Edit = 18
+        NewVersion = 19
+        CheckInMajorVersion = 20
+        NewMajorVersionOrNewVersion = 21
+        Custom = 22
+        CreateNewDocumentVersion = 23
+        CreateNewDocument = 24
+        CreateNewDocumentAsPDF = 25
+        CreateNewDocumentAsPDFA = 26
+        rollbackVersion = 27
+        Mail = 28
+        InsertOnly = 29
+        None = 30
+        Everybody = 31
+        UpdateDocumentMinorVersion = 32
+        UpdateDocumentMajorVersion = 33
     End Enum
 End Namespace

@@ -7,5 +7,11 @@ Namespace Fundamentals.Enums
         Contact = 1
         Company = 2
         CompanyContact = 3
+        ' Further members that callers use, numbered after the last value in order of first use.
+        None = 4
+        CompanyOnly = 5
+        CompanyWithContact = 6
+        ContactOnly = 7
+        Undefined = 8
     End Enum
 End Namespace

@@ -9,5 +9,24 @@ Namespace Fundamentals.Enums
         AgendaManagement = 2
         Outbox = 3
         FixedItems = 4
+        ' Further members that callers use, numbered after the last value in order of first use.
+        Meeting = 5
+        Meetings = 6
+        [Public] = 7
+        AgendaPublishedCommitee = 8
+        AgendaCommittee = 9
+        AgendaCommitteeGallery = 10
+        AgendaMeeting = 11
+        AgendaPoint = 12
+        AgendaPointGallery = 13
+        MeetingMaterial = 14
+        Corrections = 15
+        Agenda = 16
+        MyCases = 17
+        AgendaAllItems = 18
+        AgendaFixedItems = 19
+        Draft = 20
+        QueueFolder = 21
+        SignedFolder = 22
     End Enum
 End Namespace

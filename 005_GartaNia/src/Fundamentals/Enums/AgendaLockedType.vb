@@ -7,5 +7,10 @@ Namespace Fundamentals.Enums
         Closed = 1
         DoubleClosed = 2
         ExternalOpen = 3
+        ' Further members that callers use, numbered after the last value in order of first use.
+        IsOpen = 4
+        NotLocked = 5
+        External = 6
+        Canceled = 7
     End Enum
 End Namespace

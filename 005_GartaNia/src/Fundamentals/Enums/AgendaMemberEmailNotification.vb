@@ -6,5 +6,10 @@ Namespace Fundamentals.Enums
         None = 0
         Agenda = 1
         Agenda_Minutes = 2
+        ' Further members that callers use, numbered after the last value in order of first use.
+        AgendaItem = 3
+        AgendaItemAndMinutes = 4
+        All = 5
+        AllAgendas_NoAppendix_NoMinutes = 6
     End Enum
 End Namespace

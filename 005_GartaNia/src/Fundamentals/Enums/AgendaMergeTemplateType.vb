@@ -9,5 +9,12 @@ Namespace Fundamentals.Enums
         Agenda_Item_Decision
         Agenda_Item_Outbox
         Agenda_External
+        ' Further members that callers use, numbered after the last value in order of first use.
+        Agenda = 6
+        None = 7
+        AgendaItems = 8
+        AgendaDecisionMakingTable = 9
+        AgendaDecisionMakingFollowUPCommitteeTable = 10
+        AgendaExternalMeeting = 11
     End Enum
 End Namespace

@@ -10,5 +10,21 @@ Namespace Fundamentals.Enums
         Page_break = 4
         ItemsHolder = 5
         Hyperlinks = 6
+        ' Further members that callers use, numbered after the last value in order of first use.
+        SimpleField = 7
+        LoopBasedOnProperiesList = 8
+        LoopBasedOnCollection = 9
+        ReplaceItemWithContent = 10
+        NotInUse = 11
+        Label = 12
+        HtmlString = 13
+        AttendeeString = 14
+        List = 15
+        None = 16
+        SingleValue = 17
+        ItemList = 18
+        Table = 19
+        Link = 20
+        PageBreak = 21
     End Enum
 End Namespace

@@ -10,5 +10,13 @@ Namespace Fundamentals.Enums
         AgendaMeeting = 3
         AgendaMeetingWithItems = 4
         AgendaItem = 5
+        ' Further members that callers use, numbered after the last value in order of first use.
+        Folder = 6
+        Committee = 7
+        Meeting = 8
+        AgendaItemFile = 9
+        Classification = 10
+        Location = 11
+        AgendaObjectCombinedField = 12
     End Enum
 End Namespace

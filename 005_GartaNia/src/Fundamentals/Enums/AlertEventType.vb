@@ -12,5 +12,13 @@ Namespace Fundamentals.Enums
         GartaniaDrive = 4
         AlertNotification = 5
         UserExpirePassword = 6
+        ' Further members that callers use, numbered after the last value in order of first use.
+        GartaniaDriveMissingFilesAlert = 7
+        WatchFolderNotEmpty = 8
+        Notification = 9
+        SigningAlert = 10
+        SystemAlert = 11
+        SigningNeed = 12
+        NewTask = 13
     End Enum
 End Namespace

@@ -11,5 +11,8 @@ Namespace Fundamentals.Enums
         ThisMonth = 5
         LastMonth = 6
         Older = 7
+        ' Further members that callers use, numbered after the last value in order of first use.
+        Earlier = 8
+        EarlierThisWeek = 9
     End Enum
 End Namespace

@@ -5,6 +5,8 @@ Namespace Fundamentals.Enums
         ''' ExchangeServer keeps value 1, and code that names it gets an obsolete warning.
         ''' </summary>
         <Obsolete("This item is no longer used")> ExchangeServer
+        ' Further members that callers use, numbered after the last value in order of first use.
+        LocalCalendar = 2
     End Enum
 
 End Namespace

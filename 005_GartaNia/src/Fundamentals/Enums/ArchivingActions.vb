@@ -6,5 +6,7 @@ Namespace Fundamentals.Enums
         DoNotArchive = 0
         Archive = 1
         InheritedFromParent = 2
+        ' Further members that callers use, numbered after the last value in order of first use.
+        InheritFromParent = 3
     End Enum
 End Namespace

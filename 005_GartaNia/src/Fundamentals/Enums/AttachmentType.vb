@@ -7,5 +7,12 @@ Namespace Fundamentals.Enums
         <Label("@General_DNOLink")> DnoLink = 2
         <Label("@General_URLToDocument")> DocumentUrl = 3
         DocumentAsPdf
+        ' Further members that callers use, numbered after the last value in order of first use.
+        Link = 5
+        Url = 6
+        clip = 7
+        UrlToDocument = 8
+        ItemVersion = 9
+        Pdf = 10
     End Enum
 End Namespace

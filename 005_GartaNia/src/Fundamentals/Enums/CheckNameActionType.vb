@@ -6,5 +6,7 @@ Namespace Fundamentals.Enums
     Public Enum CheckNameActionType
         Create = 1
         Copy
+        ' Further members that callers use, numbered after the last value in order of first use.
+        NoErrorMessage = 3
     End Enum
 End Namespace

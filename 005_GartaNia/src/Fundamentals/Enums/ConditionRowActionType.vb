@@ -7,5 +7,11 @@ Namespace Fundamentals.Enums
         SetVisibility
         SetMandatory
         AddFieldValue
+        ' Further members that callers use, numbered after the last value in order of first use.
+        MoveFieldVisibility = 4
+        ChangeMandatory = 5
+        GetFieldValue = 6
+        ChangeMandatoryProperty = 7
+        ChangeVisibleProperty = 8
     End Enum
 End Namespace

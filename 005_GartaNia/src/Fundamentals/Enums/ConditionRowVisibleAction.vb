@@ -5,5 +5,7 @@ Namespace Fundamentals.Enums
     Public Enum ConditionRowVisibleAction
         Visible = 1
         Hidden
+        ' Further members that callers use, numbered after the last value in order of first use.
+        Invisible = 3
     End Enum
 End Namespace

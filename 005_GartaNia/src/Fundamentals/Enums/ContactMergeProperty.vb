@@ -32,5 +32,29 @@ Namespace Fundamentals.Enums
         Cpr = 25
         Identity = 26
         Cvr = 27
+        ' Further members that callers use, numbered after the last value in order of first use.
+        IdentityValue = 28
+        NameFreeFormat = 29
+        CompanyCombinded = 30
+        CompanyUrl = 31
+        CompanyAddressLine1 = 32
+        CompanyAddressLine2 = 33
+        CompanyZipCode = 34
+        CompanyCity = 35
+        CompanyCountry = 36
+        CompanyPhone = 37
+        CompanySpecificPhone = 38
+        CompanyEMail = 39
+        CompanySpecificEmail = 40
+        BeneficiaryAccount = 41
+        WebPage = 42
+        PhoneNumber = 43
+        OtherPhoneNumber = 44
+        PrimaryEmail = 45
+        Email = 46
+        Address = 47
+        OtherAddress = 48
+        Entity = 49
+        CompanyAddress = 50
     End Enum
 End Namespace

@@ -6,5 +6,7 @@ Namespace Fundamentals.Enums
         PartlyDigital = 1
         Paper = 2
         NotRelevant = 3
+        ' Further members that callers use, numbered after the last value in order of first use.
+        PartiallyDigital = 4
     End Enum
 End Namespace

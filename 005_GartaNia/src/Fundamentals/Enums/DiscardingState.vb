@@ -6,5 +6,16 @@ Namespace Fundamentals.Enums
         None = 0
         Discarded
         DiscardedAsChild
+        ' Further members that callers use, numbered after the last value in order of first use.
+        Removed = 3
+        UnderDefinition = 4
+        Available = 5
+        UserSelected = 6
+        ParentFolderSelected = 7
+        NotDiscarded = 8
+        Final = 9
+        Scheduled = 10
+        Unknown = 11
+        Undefined = 12
     End Enum
 End Namespace

@@ -13,5 +13,15 @@ Namespace Fundamentals.Enums
         PublishAndSignNemID
         PublishAndSignBankID
         SaveAsDraftAndContinueEditing 'SaveAsDraft And ReOpenForEdit
+        ' Further members that callers use, numbered after the last value in order of first use.
+        Publish = 9
+        SaveAndContinueEditing = 10
+        Undefined = 11
+        PublishAndContinueEditing = 12
+        Save = 13
+        PublishAndSignWithNemId = 14
+        PublishAndSignWithBankId = 15
+        UndoCheckOut = 16
+        ContinueCheckOut = 17
     End Enum
 End Namespace

@@ -8,5 +8,9 @@ Namespace Fundamentals.Enums
         Group = 1
         UserPicker = 2
         GroupPicker = 3
+        ' Further members that callers use, numbered after the last value in order of first use.
+        Undefined = 4
+        DocumentAuthor = 5
+        MetaFormField = 6
     End Enum
 End Namespace

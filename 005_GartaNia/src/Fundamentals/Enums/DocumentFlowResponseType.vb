@@ -9,5 +9,11 @@ Namespace Fundamentals.Enums
         PositiveStopFlow
         Negative
         NegativeStopFlow
+        ' Further members that callers use, numbered after the last value in order of first use.
+        Approved = 4
+        Rejected = 5
+        StopApproved = 6
+        StopRejected = 7
+        Undefined = 8
     End Enum
 End Namespace

@@ -6,5 +6,7 @@ Namespace Fundamentals.Enums
         None = 0
         ADPassword
 
+        ' Further members that callers use, numbered after the last value in order of first use.
+        Password = 2
     End Enum
 End Namespace

@@ -6,5 +6,7 @@ Namespace Fundamentals.Enums
         Active = 0
         Completed = 1
         Cancelled = 2
+        ' Further members that callers use, numbered after the last value in order of first use.
+        InProgress = 3
     End Enum
 End Namespace

@@ -11,5 +11,7 @@ Namespace Fundamentals.Enums
         DocumentFlow_Canceled = 2
         DocumentFlowAction_Assigned = 4
         DocumentFlowAction_Completed = 8
+        ' Further members that callers use, numbered after the last value in order of first use.
+        DocumentFlow = 16
     End Enum
 End Namespace

@@ -5,5 +5,7 @@ Namespace Fundamentals.Enums
     Public Enum DocumentStatusNativeStatus
         None = 0
         Journalized = 1
+        ' Further members that callers use, numbered after the last value in order of first use.
+        Locked_Journalized = 2
     End Enum
 End Namespace

@@ -15,5 +15,9 @@ Namespace Fundamentals.Enums
         <Obsolete("This item is no longer used")> ShowIconInGreyTone = 11
         SetWhenSentToDocumentBox = 12
         ShowDocumentAsConfidential = 13
+        ' Further members that callers use, numbered after the last value in order of first use.
+        StatusOnlyOnDraft = 14
+        StatusOnlyOnPublished = 15
+        DocumentReadonly = 16
     End Enum
 End Namespace

@@ -23,5 +23,34 @@ Namespace Fundamentals.Enums
         TemporaryDocumentOnClient = 15
         SigningFormAttachment = 16
         ImportedFromOneDrive = 17
+        ' Further members that callers use, numbered after the last value in order of first use.
+        File = 18
+        Internal = 19
+        General = 20
+        Standard = 21
+        ReportToPrint = 22
+        OfficeTemplate = 23
+        GartaNiaDocument = 24
+        Local = 25
+        PublicEmbedded = 26
+        ConversationEmbedded = 27
+        Agenda_DecisionDocument = 28
+        AnnotatedDocument = 29
+        Excelworksheet = 30
+        Document = 31
+        Attachment = 32
+        Letter = 33
+        LetterMergeSourceComplex = 34
+        InternDocument = 35
+        TemplateDocument = 36
+        MergeSourceDocx = 37
+        MergeSourceTemplate = 38
+        LetterMergeTemplate = 39
+        AdditionalAppointmentDocument = 40
+        blankWord = 41
+        Extern = 42
+        Handwritten = 43
+        None = 44
+        Draft = 45
     End Enum
 End Namespace

@@ -7,5 +7,8 @@ Namespace Fundamentals.Enums
         Immediately = 1
         Daily = 2
         Weekly = 3
+        ' Further members that callers use, numbered after the last value in order of first use.
+        EmailMessage = 4
+        AllWithSubscription = 5
     End Enum
 End Namespace

@@ -126,6 +126,222 @@ Namespace Fundamentals.Enums
     OneDriveSharedDocumentsRoot = 111
     ContactEntraIdGroupRoot = 112
     AgendaPublishedRoot = 113
+    ' Further members that callers use, numbered after the last value in order of first use.
+    PDFFolder = 114
+    NOT_STARTED = 115
+    COMPLETED = 116
+    SearchResultsRoot = 117
+    SearchResultType = 118
+    RootRecentlyUsedMoveLocations = 119
+    RootFavouriteFolders = 120
+    Projects = 121
+    Favourites = 122
+    AgendaPublished = 123
+    AbRelatedContactItems = 124
+    MySignatures = 125
+    AddressBookSavedSearch = 126
+    DorterexCommonAgendaRoot = 127
+    HiddenAgendaArea = 128
+    AllAssignedToMeVirtualNode = 129
+    RecycleBin = 130
+    DailyMail = 131
+    AttachmentsExplorerFolderNode = 132
+    EmailGroupNode = 133
+    FavoritesPersonal = 134
+    NotificationFolder = 135
+    TotpAccounts = 136
+    EntraID = 137
+    AddressBookAdministration = 138
+    AddressFormatAdministration = 139
+    AddressType = 140
+    Agenda = 141
+    ContactMenu = 142
+    UserDefinedMenu = 143
+    ContactTypeTargetItem = 144
+    ContactTypeMergeTree = 145
+    ContactTypeCreateTarget = 146
+    ContactTypes = 147
+    ContactForCreate = 148
+    ContactTypeAdministration = 149
+    Country = 150
+    Currency = 151
+    DesignerField = 152
+    DesignerForm = 153
+    MetaFormMobileFormList = 154
+    MetaFormTabletFormList = 155
+    MetaFormDnweFormList = 156
+    DocumentFlowFolders = 157
+    DocumentFlow = 158
+    DocumentFlowTypeFolder = 159
+    VirtualNodeAggregator = 160
+    DocumentMenu = 161
+    DocumentStores = 162
+    DocumentTypes = 163
+    EmailTypesFolder = 164
+    AddressBook = 165
+    FileTypeFolder = 166
+    FileMenu = 167
+    GeneralNotificationTypeRootNode = 168
+    GlobalMenu = 169
+    GroupRootNode = 170
+    GroupLocalGroupsNode = 171
+    GroupADGroupsNode = 172
+    GroupEntryIdGroup = 173
+    JournalGroupsNode = 174
+    IconFolderRootNode = 175
+    IconMoveIconFoldersNode = 176
+    IconAssignRootNode = 177
+    LetterMailingListRootNode = 178
+    MailListCategoryRootNolde = 179
+    AllContactsInAddressBook = 180
+    DailyMailNode = 181
+    DnoObjectWithoutParentRootNode = 182
+    WebClientManagementFolder = 183
+    WebClientAgreementFolder = 184
+    WebClientWorkCasesFolder = 185
+    WebClientPageSettings = 186
+    Tasks = 187
+    TaskRoot = 188
+    FileTree = 189
+    PhoneTypes = 190
+    ProfileBase = 191
+    ProfileDocumentType = 192
+    ProfileFileType = 193
+    SearchCriteria = 194
+    SearchResult = 195
+    TaskList = 196
+    TaskListMove = 197
+    TaskType = 198
+    Templates = 199
+    Root = 200
+    AgendaTemplatesFolder = 201
+    Administration = 202
+    Directory = 203
+    DirectoryOffice = 204
+    DirectoryOfficeLink = 205
+    DirectoryLink = 206
+    DirectoryNode = 207
+    CommonFiles = 208
+    File = 209
+    Tools = 210
+    Inbox = 211
+    Outbox = 212
+    OutboxMessage = 213
+    InboxMessage = 214
+    InboxMessageAttachment = 215
+    Folder = 216
+    FilteredNode = 217
+    FilteredCategory = 218
+    FilteredSubject = 219
+    SubFolder = 220
+    SearchFolder = 221
+    AdvancedSearchResult = 222
+    ContactGroup = 223
+    AdministrativeUtility = 224
+    Contact = 225
+    CommandNode = 226
+    Document = 227
+    NonTransferedDocuments = 228
+    Summary = 229
+    StatusNode = 230
+    ViewDefinition = 231
+    Subject = 232
+    Category = 233
+    Template = 234
+    NotificationNode = 235
+    WebEnabledCases = 236
+    MessageJobTypeNode = 237
+    MenuNode = 238
+    MenuTreeLevel = 239
+    EntityMenu = 240
+    [Object] = 241
+    ArchiveInstanceType = 242
+    MessageJobNode = 243
+    MessageJob = 244
+    MenuActionExecute = 245
+    EmailFolder = 246
+    EmailSubFolder = 247
+    EmailSearchFolder = 248
+    MenuAction = 249
+    MenuActionDefinedMenu = 250
+    MenuActionFile = 251
+    ClipBoardText = 252
+    MenuSeparator = 253
+    ResponsibleAlias = 254
+    Reminders = 255
+    DocumentSoftLink = 256
+    CaseSoftLink = 257
+    ResponsibleAliasX500 = 258
+    DocumentLinks = 259
+    Correspondents = 260
+    CaseLinks = 261
+    HitListNode = 262
+    HitList = 263
+    SearchDocumentHitlist = 264
+    SearchContactHitlist = 265
+    Email = 266
+    EmailAttachment = 267
+    FolderEmailFolder = 268
+    ObjectLink = 269
+    ScheduledJobs = 270
+    ScheduledJobTasks = 271
+    ArchiveInstance = 272
+    RecordMessage = 273
+    AutoSavedFileNode = 274
+    ClipboardCaseEmail = 275
+    ContactGroupMemberNode = 276
+    ContactPublicationList = 277
+    AdvancedSearchActionNode = 278
+    PublicationListContact = 279
+    BdmPluginFoundDirectRootNode = 280
+    BDMPrintJobs = 281
+    TrussetRightDirNo = 282
+    TrussetRightCaseNo = 283
+    UserNode = 284
+    DnoObjectWithoutParent = 285
+    OneDrive = 286
+    MySharedDocuments = 287
+    NumberSeriesGroup = 288
+    NumberSeriesDocument = 289
+    NumberSeriesFile = 290
+    NumberSeriesTemplate = 291
+    FavouritesFolder = 292
+    SubscriptionFolder = 293
+    DnwArchive = 294
+    AutomaticDiscardingRecycleBin = 295
+    DocumentTypeProperty = 296
+    FileTypeProperty = 297
+    DocumentsFiles = 298
+    TemplateRecycleBin = 299
+    ContactRibbonMenu = 300
+    DocumentRibbonMenu = 301
+    FileRibbonMenu = 302
+    GlobalRibbonMenu = 303
+    NumberSeriesNode = 304
+    NumberSeriesObjectsNode = 305
+    NumberSeriesExpireNode = 306
+    NumberSeriesExpireDoneNode = 307
+    DocumentStore = 308
+    DocumentType = 309
+    FileType = 310
+    NoteType = 311
+    GeneralNotificationType = 312
+    DocumentsAndFilesAdministration = 313
+    AllUsers = 314
+    Users = 315
+    DisabledUsers = 316
+    HiddenUsers = 317
+    ClientUsers = 318
+    WebUsers = 319
+    MobileUsers = 320
+    InternalUsers = 321
+    ExternalUsers = 322
+    AddressBookTypes = 323
+    EmailTypes = 324
+    AgendaCommittees = 325
+    Activities = 326
+    ErrandsFolder = 327
+    OU = 328
   End Enum
 
 End Namespace
@@ -191,19 +407,27 @@ Namespace Fundamentals.Enums.Designer
     ''' The brackets escape Visual Basic keywords; the member names are Integer, Double, Date and
     ''' Boolean.
     ''' </summary>
+    WholeNumber = 0 ' another name of Integer
     [Integer] = 0
+    [Decimal] = 1 ' another name of Double
     [Double] = 1
+    DecimalNumber = 1 ' another name of Double
     CheckBox = 2
     RadioButton = 3
     [Date] = 4
+    DateTime = 4 ' another name of Date
     ComboBox = 5
     UserPicker = 6
     OU = 7
+    [String] = 8 ' another name of Text
+    TextBox = 8 ' another name of Text
     Text = 8
     MultiLineText = 9
+    LongText = 9 ' another name of MultiLineText
     ComplexCustomField = 10
     NoMatter = 11
     BuiltIn = 12
+    BuiltInField = 12 ' another name of BuiltIn
     PartPicker = 13
     TabItem = 14
     TabControl = 15
@@ -220,6 +444,7 @@ Namespace Fundamentals.Enums.Designer
     WorkflowProperty = 26
     UserPickerSelection = 27
     [Boolean] = 28
+    Bool = 28 ' another name of Boolean
     ExternalLookup = 29
     ''' <summary>
     ''' Value 30 is not assigned here.
@@ -240,7 +465,6 @@ Namespace Fundamentals.Enums.Designer
     Gesprekken_veld = 43
     Eenvoudig_raster_veld = 44
     Koppelingen_veld = 45
-    BuiltInField = BuiltIn
     ActionDate = 46
     Email = 47
     HyperLink = 48
@@ -257,12 +481,10 @@ Namespace Fundamentals.Enums.Designer
     SelectList = 59
     AutoSearchTextBox = 60
     MultiAutoSearchTextBox = 61
-    Bool = [Boolean]
     DropDown = 62
     Numeric = 63
     Currency = 64
     CreatableDate = 65
-    TextBox = Text
     RichTextBox = 66
     SystemColumn = 67
     NoneCharacteristic = 68
@@ -278,8 +500,6 @@ Namespace Fundamentals.Enums.Designer
     DIGITALCLOCK = 78
     LABEL = 79
     FILENUMBER = 80
-    DATETIME = [Date]
-    DECIMALNUMBER = [Double]
     LIST = 81
     Part = 82
     StateArchiveLookup = 83
@@ -299,8 +519,6 @@ Namespace Fundamentals.Enums.Designer
     SingleOption = 97
     MultiOption = 98
     Unique_Identifier_Key = 99
-    [Decimal] = [Double]
-    [String] = Text
     [Select] = 100
     PdfStrip = 101
     HtmlStrip = 102
@@ -436,10 +654,8 @@ Namespace Fundamentals.Enums.Designer
     IntWfPropety = 232
     CollectionIntWfPropety = 233
     UserMergeField = 234
-    WholeNumber = [Integer]
     DocumentBarcode = 235
     IconSet = 236
-    LongText = MultiLineText
     Universal = 237
     AutoAssign = 238
     ResourceBox = 239
@@ -513,6 +729,14 @@ Namespace Fundamentals.Enums.Designer
     <Obsolete("Not in use. Use object property instead", True)>
     HandleContactsWithoutPrimaryEmailType = 34
 
+    ' Further members that callers use, numbered after the last value in order of first use.
+    Mandatory = 35
+    IncludeUsers = 36
+    IncludeGroups = 37
+    MaxValueAsNumberOfChars = 38
+    CodeType = 39
+    MaxValueAsDigits = 40
+    ComboBoxValueRelatedValueList = 41
   End Enum
 
   Namespace SuperGrid
@@ -523,6 +747,9 @@ Namespace Fundamentals.Enums.Designer
       Both = 0
       Grid = 1 'Grid
       Sheet = 2 'Worksheet
+      ' Further members that callers use, numbered after the last value in order of first use.
+      Text = 3
+      xshd = 4
     End Enum
   End Namespace
 
@@ -555,11 +782,20 @@ Namespace Fundamentals.Enums.Designer
     NameBeforeAlias = 0
     AliasBeforeName = 1
     NoAliasInText = 2
+    ' Further members that callers use, numbered after the last value in order of first use.
+    NoAlias_Only = 3
+    AliasTranslation = 4
+    TranslationAlias = 5
+    Translation = 6
   End Enum
 
   Public Enum FormUsage
     General = 0
     Agenda = 1
+    ' Further members that callers use, numbered after the last value in order of first use.
+    FormView = 2
+    NoAction = 3
+    Control = 4
   End Enum
 
   Public Enum FormType
@@ -577,6 +813,62 @@ Namespace Fundamentals.Enums.Designer
     User = 7
     LetterMailingList = 8
     DocumentCheckIn = 9
+    ' Further members that callers use, numbered after the last value in order of first use.
+    Workflow = 10
+    ReportForm = 11
+    WorkflowFormTrigger = 12
+    StructureForm = 13
+    DataForm = 14
+    FileForm = 15
+    ActionForm = 16
+    ImportExportForm = 17
+    NoteForm = 18
+    Task = 19
+    Contact = 20
+    Form = 21
+    LetterMailing = 22
+    Subform = 23
+    ID = 24
+    Project = 25
+    CaseTitle = 26
+    SubEntity = 27
+    Classification = 28
+    Criteria = 29
+    CaseFolder = 30
+    None = 31
+    ActionPlan = 32
+    Share = 33
+    Attachments = 34
+    Folder = 35
+    Location = 36
+    WorkflowDefinition = 37
+    ClientForm = 38
+    Report = 39
+    Import = 40
+    TaskModule = 41
+    OrgChart = 42
+    DebitInvoice = 43
+    SelfServiceWeb = 44
+    WebCase = 45
+    Email = 46
+    QuoteRequest = 47
+    IntegrationBridge = 48
+    MetaFormsMobileDesigner = 49
+    MetaFormsTabletDesigner = 50
+    MetaFormsDnweDesigner = 51
+    Letters = 52
+    Files = 53
+    Documents = 54
+    Tasks = 55
+    Organization = 56
+    Persons = 57
+    WorkFlowForms = 58
+    Users = 59
+    MailingLists = 60
+    CheckInDoc = 61
+    GeneralNotification = 62
+    Create = 63
+    StartUpForm = 64
   End Enum
 
   ''' <summary>
@@ -874,6 +1166,511 @@ Namespace Fundamentals.Enums.Designer
 
     ExplorerView_HasWebPage = 8085
 
+    ' Further members that callers use, numbered after the last value in order of first use.
+    ItemSelectorsOnLine = 8086
+    ItemSelectorOnLine = 8087
+    SenderSelectorOnLine = 8088
+    RecipientSelectorOnLine = 8089
+    ContactSelector = 8090
+    ContactFromGroupSelector = 8091
+    ContactSelectorOnLine = 8092
+    ContactFromGroupSelectorOnLine = 8093
+    IntegerOnLine = 8094
+    DoubleOnLine = 8095
+    MonetaryValueOnLine = 8096
+    ItemSelector = 8097
+    SimpleGrid = 8098
+    ImageSelector = 8099
+    MultiLineText = 8100
+    AgendaCommittee_Relation = 8101
+    AgendaMaster_Relation = 8102
+    AgendaMeeting_Date = 8103
+    AgendaMeeting_Location = 8104
+    DescriptionOfService_Reference = 8105
+    CVR_Custom_Other = 8106
+    CPRNumber_Custom_Other = 8107
+    DUNS_Custom_Other = 8108
+    Country_Custom_Other = 8109
+    City_Custom_Other = 8110
+    ZipCode_Custom_Other = 8111
+    Country_Custom_Job = 8112
+    City_Custom_Job = 8113
+    ZipCode_Custom_Job = 8114
+    Province_Custom_Job = 8115
+    EAN_Custom_Job = 8116
+    CPRNumber_Custom_Person = 8117
+    DocumentTitle = 8118
+    DocumentNo = 8119
+    DocumentCheckOut = 8120
+    DocumentCreated = 8121
+    DocumentCreatedBy = 8122
+    DocumentStore = 8123
+    DocumentFormat = 8124
+    DocumentFileSize = 8125
+    DocumentEdited = 8126
+    DocumentEditedBy = 8127
+    DocumentActiveVersionNo = 8128
+    DocumentPublished = 8129
+    DocumentPublishedBy = 8130
+    DocumentStatus = 8131
+    DocumentDescription = 8132
+    FileNo = 8133
+    FileCreated = 8134
+    FileCreatedBy = 8135
+    FileDescription = 8136
+    FileSubFileCount = 8137
+    FileEdited = 8138
+    FileEditedBy = 8139
+    FileFinishDate = 8140
+    FileId = 8141
+    FileStatus = 8142
+    FileTitle = 8143
+    ContactDisplayName = 8144
+    ContactAccount = 8145
+    Account = 8146
+    Activities = 8147
+    ActivityStreamContent = 8148
+    ActivityStreamEntry = 8149
+    ActivityStreamTitle = 8150
+    InfoConrol = 8151
+    InfoControlEmpty = 8152
+    Parties = 8153
+    CompanyCVR = 8154
+    SubDependingContent = 8155
+    PartiesPart = 8156
+    CurrencyPart = 8157
+    ModelHistory = 8158
+    IdentityControl = 8159
+    Signature = 8160
+    None = 8161
+    CaseWorkerInternal = 8162
+    Contact = 8163
+    ContactCompanyPerson = 8164
+    CaseWorker = 8165
+    CaseResponsible = 8166
+    ContactSelectorProjectSubscribers = 8167
+    PartOfTheDay = 8168
+    MeetingTime = 8169
+    Municipality = 8170
+    Folder = 8171
+    AddressBook = 8172
+    MirrorExistingfield = 8173
+    CloseButton = 8174
+    Report = 8175
+    Activity = 8176
+    NearestOu = 8177
+    AccessToPublicMetaform = 8178
+    Project = 8179
+    Agenda = 8180
+    Document = 8181
+    SharingToExternalOrg = 8182
+    MinutesOfMeeting = 8183
+    Conference = 8184
+    ConferenceUrl = 8185
+    DocumentLocation = 8186
+    ConferenceRecordingUrl = 8187
+    ExternalConference = 8188
+    ExternalConferenceAccess = 8189
+    ConferenceComputer = 8190
+    SmsId = 8191
+    PlaceOfMeeting = 8192
+    Kvh = 8193
+    SignerCpr = 8194
+    JournalizingSubject = 8195
+    JournalizingNumber = 8196
+    ExternalSigner = 8197
+    VideoConferencingEndpoint = 8198
+    DateTimeControl = 8199
+    ConferenceView = 8200
+    CaseAccess = 8201
+    Form = 8202
+    KleConspect = 8203
+    DocumentAmount = 8204
+    MailData = 8205
+    ContentType_Contact = 8206
+    Contact_categories = 8207
+    Name = 8208
+    Lastupdate = 8209
+    NumericDate1 = 8210
+    NumericDate3 = 8211
+    NumericDate2 = 8212
+    NumericDate4 = 8213
+    NumericDate5 = 8214
+    PX_NumericDate1 = 8215
+    PX_NumericDate2 = 8216
+    PX_NumericDate3 = 8217
+    PX_NumericDate4 = 8218
+    PX_NumericDate5 = 8219
+    PX_NumericDate6 = 8220
+    PX_NumericDate7 = 8221
+    NameSetId = 8222
+    AccessRuleSetId = 8223
+    Entrydate = 8224
+    DocumentLink = 8225
+    Filenumber = 8226
+    Version = 8227
+    Fingerprint = 8228
+    Attachments = 8229
+    Category = 8230
+    FileSize = 8231
+    Type = 8232
+    State = 8233
+    WFStatus = 8234
+    AllParts = 8235
+    ProjectCreatedDate = 8236
+    FinishDate = 8237
+    ProjectLastEditedDate = 8238
+    DocumentCreatedDate = 8239
+    DocumentCheckOutDate = 8240
+    DocumentDateTaken = 8241
+    DocumentLastEditedDate = 8242
+    DocumentPublishedDate = 8243
+    DocumentPropertiesModificationDate = 8244
+    ContactCreatedDate = 8245
+    ContactLastEditedDate = 8246
+    TaskCreatedDate = 8247
+    TaskStartingDate = 8248
+    TaskDueDate = 8249
+    TaskFinishDate = 8250
+    FormCreatedDate = 8251
+    FormLastEditedDate = 8252
+    Responsible = 8253
+    Description = 8254
+    AutomaticDiscarding = 8255
+    Codeofarchiving = 8256
+    Vkoriginal = 8257
+    Title = 8258
+    SubjectInstitution = 8259
+    BuildingLocalization = 8260
+    Address = 8261
+    Picture = 8262
+    Lead = 8263
+    Expirationdate = 8264
+    Priority = 8265
+    DocumentExpirationdate = 8266
+    TotalNetWorthMax = 8267
+    TotalNetWorthMin = 8268
+    GartaniaCurrency = 8269
+    GDPR_Status = 8270
+    Documentation = 8271
+    Responsible_Employee = 8272
+    File_Contract_Key = 8273
+    Personal_Representative = 8274
+    Document_Name = 8275
+    Document_DocumentCount = 8276
+    Document_ProjectNumber = 8277
+    Document_ProjectName = 8278
+    Document_DocumentDirection = 8279
+    Propose_DocumentTemplateName = 8280
+    Propose_TemplateNumber = 8281
+    Propose_TemplateVersion = 8282
+    Attachment_Created = 8283
+    Attachment_Checkout = 8284
+    Attachment_PictureDateTaken = 8285
+    Attachment_CreatedBy = 8286
+    Attachment_LastEdited = 8287
+    Attachment_LastEditedBy = 8288
+    Searching_File_Number = 8289
+    Searching_File_Name = 8290
+    Searching_Journal_Journal_Type = 8291
+    Searching_Journal_Journal_Number = 8292
+    Searching_Software_License_Part_Type = 8293
+    Searching_Software_License_Part_Number = 8294
+    Searching_Attachment_FileSize = 8295
+    Searching_Attachment_Created = 8296
+    Searching_Attachment_CreatedBy = 8297
+    Searching_Task_Details_Subject = 8298
+    Searching_Task_Details_TaskType = 8299
+    Searching_Task_Details_TaskTypeText = 8300
+    Searching_Task_Details_DueDate = 8301
+    Searching_Task_Details_StartDate = 8302
+    Searching_Task_Details_Status = 8303
+    Searching_Task_Details_Priority = 8304
+    Searching_Task_Details_Fulfilled = 8305
+    Searching_Task_Details_AssignedTo = 8306
+    Searching_Task_Details_FinishDate = 8307
+    Searching_Task_Details_TotalWork = 8308
+    Searching_Task_Details_ActualWork = 8309
+    Searching_Task_Details_Companies = 8310
+    Searching_Task_Details_Kilometers = 8311
+    Searching_Task_Details_PaymentInformation = 8312
+    Searching_Task_Details_ListOfReminders = 8313
+    Searching_Task_Details_SendReminderToAssignedTo = 8314
+    Searching_Task_Details_SendReminderToSelf = 8315
+    Searching_Task_Details_DocumentType = 8316
+    DNWE_FILLDOCUMENTTITLE = 8317
+    DNWE_DISABLEMERGE = 8318
+    OpenDocumentForPublishing = 8319
+    OpenDocumentForPublishingBy = 8320
+    General_StatusChanged = 8321
+    General_StatusChangedBy = 8322
+    Addressbook_Addresses = 8323
+    Addressbook_Company = 8324
+    Addressbook_EMail = 8325
+    Addressbook_FullName = 8326
+    Addressbook_Persons = 8327
+    Addressbook_Phone = 8328
+    Addressbook_URL = 8329
+    Addressbook_FirstName = 8330
+    Addressbook_LastName = 8331
+    Addressbook_AddressBookType = 8332
+    Company_Name = 8333
+    Company_Created = 8334
+    Company_CreatedBy = 8335
+    Company_LastEdited = 8336
+    Company_LastEditedBy = 8337
+    Company_Account = 8338
+    Company_CVRNumber = 8339
+    Company_ExpirationDate = 8340
+    Delimiter = 8341
+    Information = 8342
+    LinkButton = 8343
+    MirrorField = 8344
+    Outlook_Report = 8345
+    Registration_Created = 8346
+    Registration_CreatedBy = 8347
+    Registration_LastEdited = 8348
+    Registration_LastEditedBy = 8349
+    MailList = 8350
+    DailyMail = 8351
+    General_CaseDescription = 8352
+    General_DocumentDescription = 8353
+    ExternalPublish = 8354
+    ExternalPublishSitePath = 8355
+    LoginName = 8356
+    UserSync_Address = 8357
+    UserSync_Company = 8358
+    UserSync_Department = 8359
+    UserSync_Description = 8360
+    UserSync_Office = 8361
+    UserSync_Domain = 8362
+    UserSync_Email = 8363
+    UserSync_FirstName = 8364
+    UserSync_Groups = 8365
+    UserSync_HomeDirectory = 8366
+    UserSync_Initials = 8367
+    UserSync_LastName = 8368
+    UserSync_Manager = 8369
+    UserSync_Phone = 8370
+    UserSync_Profile = 8371
+    UserSync_UserName = 8372
+    UserSync_WebPage = 8373
+    General_CaseKey = 8374
+    UserSync_Position = 8375
+    MirrorField_Information = 8376
+    MirrorField_Attachment_Icons = 8377
+    MirrorField_Name = 8378
+    MirrorField_Number2 = 8379
+    MirrorField_Title = 8380
+    MirrorField_Created = 8381
+    MirrorField_CreatedBy = 8382
+    MirrorField_LastEdited = 8383
+    MirrorField_LastEditedBy = 8384
+    General_Items = 8385
+    MirrorField_Journal_Type = 8386
+    MirrorField_ParentType = 8387
+    MirrorField_Part_Type = 8388
+    MirrorField_Status = 8389
+    MirrorField_Description = 8390
+    MirrorField_DocumentDirection = 8391
+    MirrorField_StateIcons = 8392
+    ConfidentialContactPhone = 8393
+    AbsoluteParentPath = 8394
+    General_Attachment = 8395
+    General_Created = 8396
+    General_CreatedBy = 8397
+    General_Description = 8398
+    General_Icons = 8399
+    General_LastEdited = 8400
+    General_LastEditedBy = 8401
+    General_Name = 8402
+    General_Number = 8403
+    General_OpenForPublishing = 8404
+    General_OpenForPublishingBy = 8405
+    General_Status = 8406
+    General_Type = 8407
+    General_Version = 8408
+    General_StateIcons = 8409
+    General_HasWebPage = 8410
+    General_EnableProjectArchiving = 8411
+    General_EnableFileArchiving = 8412
+    Document_EnableDocumentArchiving = 8413
+    General_PDCode = 8414
+    Document_PDCode = 8415
+    General_PDCode_FileType = 8416
+    infoMail_responsible = 8417
+    infoMail_maillisttype = 8418
+    infoMail_maillistsender = 8419
+    infoMail_attention = 8420
+    infoMail_copyTo = 8421
+    infoMail_group = 8422
+    General_PDDate = 8423
+    General_DocumentDeliveryType = 8424
+    General_CPR = 8425
+    General_DefaultPage = 8426
+    General_JournalItem_JournalDate = 8427
+    MirrorField_JournalDate = 8428
+    Searching_Journal_JournalDate = 8429
+    General_Task_FinishDate = 8430
+    MirrorField_FinishDate = 8431
+    Searching_Task_Details_OverdueDate = 8432
+    Custom_Field_None = 8433
+    Custom_Field_Subjects = 8434
+    MirrorField_ActivityList = 8435
+    General_MultpleNearestOU = 8436
+    SKI_AccountPicker = 8437
+    General_PrimaryDepartment = 8438
+    MirrorField_Localization = 8439
+    General_ContainerEmailDirection = 8440
+    General_PublicAccess = 8441
+    General_AgendaItem = 8442
+    General_AgendaItemAttachments = 8443
+    General_AgendaItemHistory = 8444
+    General_Account = 8445
+    General_Address = 8446
+    General_CPRNumber = 8447
+    General_CVRNumber = 8448
+    General_EmailAddress = 8449
+    General_Phone = 8450
+    General_URL = 8451
+    General_Company = 8452
+    General_Person = 8453
+    General_LastName = 8454
+    General_FirstName = 8455
+    General_Position = 8456
+    General_Comment = 8457
+    General_SupportedCurrency = 8458
+    General_AdditionalComment = 8459
+    General_SigningProfileName = 8460
+    NoAction = 8461
+    OrganizationalUnit = 8462
+    Distribution = 8463
+    Account_XID = 8464
+    Address_AddressXID = 8465
+    Contact_CompanyName_XID = 8466
+    Company_PrimaryPerson_XID = 8467
+    Contact_CPR_XID = 8468
+    Company_CVR_XID = 8469
+    EmailAddress_EmailAddressXID = 8470
+    Contact_FirstName_XID = 8471
+    Contact_LastName_XID = 8472
+    PhoneNumber_PhoneNumberXID = 8473
+    Person_Position_XID = 8474
+    Object_Disabled_XID = 8475
+    Contact_Url_XID = 8476
+    SortingNodeType = 8477
+    Creator = 8478
+    SortingCreatedBy = 8479
+    LastEditor = 8480
+    SortingLastEditedBy = 8481
+    CurrentStatus = 8482
+    SortingStatus = 8483
+    DocumentType = 8484
+    SortingDocumentType = 8485
+    sortingFileType = 8486
+    Template = 8487
+    CurrentTemplate = 8488
+    CheckOutUserId = 8489
+    OwnerUserId = 8490
+    OwnerEditorId = 8491
+    OwnerStatusId = 8492
+    PublishedBy = 8493
+    PublisherContentItems = 8494
+    FileCreator = 8495
+    FileLastEditor = 8496
+    OwnerFileStatusId = 8497
+    ArchivingCodeId = 8498
+    SortingArchivingCode = 8499
+    FileFolderLastModified = 8500
+    Undefined = 8501
+    Created = 8502
+    CreatedBy = 8503
+    LastEdited = 8504
+    LastEditedBy = 8505
+    FormName = 8506
+    FormRevisionMaxDateVigor = 8507
+    NodeClass = 8508
+    NodeTypeId = 8509
+    Number = 8510
+    CaseNumber = 8511
+    CreatedDateTime = 8512
+    CheckOutDate = 8513
+    DateTaken = 8514
+    CreatedByName = 8515
+    LastEditedDateTime = 8516
+    LastEditedByName = 8517
+    Journal = 8518
+    Classification = 8519
+    CorrespondentPart = 8520
+    RecipientPart = 8521
+    Status = 8522
+    StatusCode = 8523
+    Summary = 8524
+    TypeName = 8525
+    DocumentVersion = 8526
+    CaseTypeName = 8527
+    HasAttachment = 8528
+    Numeration = 8529
+    DocumentTypeName = 8530
+    PartTemplateId = 8531
+    TemplateVersion = 8532
+    Size = 8533
+    CommentAndSubject = 8534
+    WorkingByUserName = 8535
+    WorkingByCreatedDateTime = 8536
+    WorkingByCreatedName = 8537
+    NearestOrgunitName = 8538
+    WorkingByLastEditedDateTime = 8539
+    ParentFileNumber = 8540
+    DocumentProjectNumber = 8541
+    ParentFileTitle = 8542
+    DocumentProjectTitle = 8543
+    RecordCategoryFunctionText = 8544
+    StatusText = 8545
+    RecipientText = 8546
+    PublishedDate = 8547
+    PublishedDateTime = 8548
+    PublishedByName = 8549
+    CaseTitle = 8550
+    ContactNumber = 8551
+    CaseCreated = 8552
+    CasesCreatedBy = 8553
+    CaseModified = 8554
+    CaseEditedBy = 8555
+    NumberOfDocuments = 8556
+    CaseStatus = 8557
+    CaseDescription = 8558
+    RecordCategoryFunctionTitleText = 8559
+    Recipient = 8560
+    AutomaticDiscardingCodeId = 8561
+    AutomaticDiscardingCodeName = 8562
+    ClassificationDate = 8563
+    FinishDateTime = 8564
+    JournalDateTime = 8565
+    ArchivingAction = 8566
+    IsPrivate = 8567
+    IdentityValue = 8568
+    LatestActiveVersionDescription = 8569
+    DocumentDirectionString = 8570
+    MailListSender = 8571
+    MailListAttention = 8572
+    MailListCopyTo = 8573
+    MailListDepartmentDisplayName = 8574
+    MailListResponsibleUserName = 8575
+    MailListName = 8576
+    HasWebPage = 8577
+    ExternalLookup = 8578
+    CheckBoxList = 8579
+    Keywords = 8580
+    RadioButtonList = 8581
+    Combobox = 8582
+    Remarks = 8583
+    SignatureBox = 8584
+    Link = 8585
+    MailListField = 8586
+    DocumentDirectionField = 8587
+    IdentityField = 8588
+    DescriptionField = 8589
   End Enum
 
   Public Enum ColumnViewDedicatedField
@@ -881,6 +1678,10 @@ Namespace Fundamentals.Enums.Designer
     ''' No member is 0, so an unassigned ColumnViewDedicatedField holds a value with no name.
     ''' </summary>
     outlookSenderName = 1
+    ' Further members that callers use, numbered after the last value in order of first use.
+    SenderAddress = 2
+    SenderName = 3
+    ShortenFrom = 4
   End Enum
 
 
@@ -909,6 +1710,13 @@ Namespace Fundamentals.Enums.Designer
     ''' Value 20 is not assigned here.
     ''' </summary>
     TemplateSigningTab = 21
+    ' Further members that callers use, numbered after the last value in order of first use.
+    Note = 22
+    NoteChild = 23
+    NoteGroup = 24
+    SystemProperty = 25
+    ExternalNote = 26
+    ExternalNoteGroup = 27
   End Enum
 
   Public Enum FormKind
@@ -916,6 +1724,20 @@ Namespace Fundamentals.Enums.Designer
     Mobile = 1
     Tablet = 2
     Dnwe = 3
+    ' Further members that callers use, numbered after the last value in order of first use.
+    Normal = 4
+    DataStorageForm = 5
+    EmbeddedVirtualContactForm = 6
+    System = 7
+    CaseForm = 8
+    ActivitiesForm = 9
+    All = 10
+    Standard = 11
+    NoAction = 12
+    Model = 13
+    MetaFormsMobileDesigner = 14
+    MetaFormsTabletDesigner = 15
+    MetaFormsDnweDesigner = 16
   End Enum
 
 
@@ -962,6 +1784,52 @@ Namespace Fundamentals.Model.Configuration
     VacationService = 30
     ngDPService = 31
     EntraIdSynchronizationService = 32
+    ' Further members that callers use, numbered after the last value in order of first use.
+    Server = 33
+    ADSyncronizationService = 34
+    DtSearchIndexingService = 35
+    ImageTextExtractionService = 36
+    NotificationService = 37
+    TextExtractionService = 38
+    WorkflowEmailService = 39
+    WorkFlowEventManager = 40
+    ThumbnailPreviewCreationService = 41
+    DocumentImportService = 42
+    PermissionChangeTrackingService = 43
+    PropertyMonitorService = 44
+    AutomaticDiscardingService = 45
+    VideoConvertorService = 46
+    CVRImportingService = 47
+    RageServer = 48
+    DNWENotificationService = 49
+    GartaniaCVRService = 50
+    GartaNiaVacationService = 51
+    EntraIdSyncService = 52
+    CVRImport = 53
+    CVRServices = 54
+    PermissionChangeTracker = 55
+    CustomPropertyMonitor = 56
+    EmailDispatcher = 57
+    MailRoomImport = 58
+    MobileAlerts = 59
+    Signing = 60
+    WebHook = 61
+    EntraIdSync = 62
+    MobileService = 63
+    [Property] = 64
+    ThumbnailPreviewCreation = 65
+    DocumentImport = 66
+    EntraIdSyncronization = 67
+    WFCollectEmailService = 68
+    WebHookOptions = 69
+    dtSearchIndexing = 70
+    IntegrationService = 71
+    TIPC_SyncThread = 72
+    TIPC_WorkstationNT = 73
+    Unknown = 74
+    NONE = 75
+    WebServerConfiguration = 76
+    ClientConfiguration = 77
   End Enum
 End Namespace
 
@@ -969,6 +1837,10 @@ Namespace Fundamentals.Model.MicrosoftOfficeProperty
   Public Enum GartaNiaFieldType
     BuiltIn = 0
     Custom = 1
+    ' Further members that callers use, numbered after the last value in order of first use.
+    GartaNiaBuiltInField = 2
+    CustomField = 3
+    Field = 4
   End Enum
 End Namespace
 
@@ -982,6 +1854,8 @@ Namespace Fundamentals.Model.ExternalPublish
     SharePoint = 2
     Ftp = 3
     SharePointOnline = 4
+    ' Further members that callers use, numbered after the last value in order of first use.
+    FilenetNordanixAcanto = 5
   End Enum
 End Namespace
 
@@ -999,6 +1873,7 @@ Namespace Fundamentals.Enums.Workflow
     Terminated = 4
 
     'UP-18518 BEGIN
+    _Default = 99 ' another name of None
     None = 99
     'UP-18518 END
 
@@ -1010,7 +1885,6 @@ Namespace Fundamentals.Enums.Workflow
     Initial = 104
     NotRunning = 105
     All = 106
-    _Default = None
   End Enum
 
 
@@ -1030,6 +1904,8 @@ Namespace Fundamentals.Enums
     [Idled]
     [Aborted]
     [EventSent]
+    ' Further members that callers use, numbered after the last value in order of first use.
+    cs = 6
   End Enum
 
 End Namespace
@@ -1044,6 +1920,11 @@ Namespace Fundamentals.Enums.Workflow
     [PlusSeven] = -7
     [PlusTen] = -10
     [PlusThirty] = -30
+    ' Further members that callers use, numbered after the last value in order of first use.
+    NextWeek = 0
+    NextWorkdayBlock = 1
+    NextMonth = 2
+    NextWorkday = 3
   End Enum
 
   ''' <summary>
@@ -1055,6 +1936,21 @@ Namespace Fundamentals.Enums.Workflow
     [XDaysBeforeDateMetaField] = 3
     [XDaysAfterDateMetaField] = 4
     [XDaysBeforeDueDate] = 5
+    ' Further members that callers use, numbered after the last value in order of first use.
+    RightAfterTaskCreated = 6
+    XdaysAfterDate = 7
+    XdaysBeforeDate = 8
+    XDaysAfterTask = 9
+    DateActivated = 10
+    AfterDatePickerMetaField = 11
+    AfterDateActivatedWithoutDatePickerMetafield = 12
+    BeforeDatePickerMetaField = 13
+    RelativeToDateWithoutDatePickerMetaField = 14
+    DueDate = 15
+    DateFieldMinusAmountOfDays = 16
+    DateFieldPlusAmountOfDays = 17
+    PlannedActivationDateMinusAmountOfDays = 18
+    PlannedExpiryDateMinusAmountOfDays = 19
   End Enum
   ''' <summary>
   ''' Values are implicit (Success = 0 through NotImplemented = 3), so reordering changes them.
@@ -1089,6 +1985,24 @@ Namespace Fundamentals.Enums.Workflow
     [WorkflowStarterManager] = 8
     [WorkflowSystemProperty] = 9
     [WorkflowSystemPropertyManager] = 10
+    ' Further members that callers use, numbered after the last value in order of first use.
+    CurrentUserEmail = 11
+    CurrentUserName = 12
+    CurrentUserId = 13
+    CurrentUserFullName = 14
+    CurrentUserIdFromString = 15
+    UserManager = 16
+    User = 17
+    UserField = 18
+    UserFieldManager = 19
+    CurrentUser = 20
+    CurrentUserManager = 21
+    IntWFP = 22
+    Int = 23
+    IntArrayWFP = 24
+    IntArray = 25
+    StringWFP = 26
+    StringArrayWFP = 27
   End Enum
 
   ''' <summary>
@@ -1110,6 +2024,10 @@ Namespace Fundamentals.Enums.Workflow
     ''' ShortcutToInstanceObject is 6, not 5.
     ''' </summary>
     BothShortcuts = 5
+    ' Further members that callers use, numbered after the last value in order of first use.
+    PdfDocument = 6
+    SourcePdf = 7
+    LetterPdf = 8
   End Enum
 
   ''' <summary>

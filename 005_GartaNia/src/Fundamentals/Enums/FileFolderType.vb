@@ -9,5 +9,14 @@ Namespace Fundamentals.Enums
         UploadedImages = 4
         UploadedVideos = 5
         UploadedMedia = 6
+        ' Further members that callers use, numbered after the last value in order of first use.
+        Trash = 7
+        UploadedDocumentsFolder = 8
+        UploadedImagesFolder = 9
+        UploadedVideosFolder = 10
+        UploadedMediaFolder = 11
+        Folder = 12
+        [Default] = 13
+        DrawingFolder = 14
     End Enum
 End Namespace

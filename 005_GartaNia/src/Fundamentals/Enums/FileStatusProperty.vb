@@ -13,5 +13,7 @@ Namespace Fundamentals.Enums
         StatusNotSetByUser = 7
         HideProjectInSearch = 8
         HideStatusInFilter = 9
+        ' Further members that callers use, numbered after the last value in order of first use.
+        FileIsLocked = 10
     End Enum
 End Namespace

@@ -7,5 +7,8 @@ Namespace Fundamentals.Enums
         Normal = 0
         Minimized = 1
         Maximized = 2
+        ' Further members that callers use, numbered after the last value in order of first use.
+        Undefined = 3
+        _nothing = 4
     End Enum
 End Namespace

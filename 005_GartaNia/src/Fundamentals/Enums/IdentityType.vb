@@ -6,5 +6,9 @@ Namespace Fundamentals.Enums
         ProjectId = 1
         Company = 2
         Person = 3
+        ' Further members that callers use, numbered after the last value in order of first use.
+        CPRNumber = 4
+        Unknown = 5
+        SIN = 6
     End Enum
 End Namespace

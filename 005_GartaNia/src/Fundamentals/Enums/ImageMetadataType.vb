@@ -131,5 +131,13 @@ Namespace Fundamentals.Enums
         UserComment
         GPSProcessingMethod
         GPSAreaInformation
+        ' Further members that callers use, numbered after the last value in order of first use.
+        [Date] = 118
+        LensSpecification = 119
+        LensMake = 120
+        LensModel = 121
+        SerialNumber = 122
+        FocalLengthIn35mmFormat = 123
+        Gamma = 124
     End Enum
 End Namespace

@@ -6,5 +6,8 @@ Namespace Fundamentals.Enums
         All = 0
         InternalOnly = 1
         ExternalOnly = 2
+        ' Further members that callers use, numbered after the last value in order of first use.
+        Internal = 3
+        External = 4
     End Enum
 End Namespace

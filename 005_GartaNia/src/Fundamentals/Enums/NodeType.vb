@@ -4,37 +4,39 @@ Namespace Fundamentals.Enums
     ''' callers: None 0 (the default), OU 1, OUFolder 2, File 3, FileFolder 4, Document 5, DocumentFolder
     ''' 12 and FavouriteFolder 135 (the favourites parent type). The rest are numbered in order of first
     ''' use. Names that callers use for the same kind are other names of the same value.
+    ''' Within one value the names stand in the order that makes ToString (under Mono) give the main name,
+    ''' the one without the "another name of" remark; adding members can change that, so check it again.
     ''' </summary>
     Public Enum NodeType
         Unknown = -1
+        Undefined = 0 ' another name of None
+        Non_Specified = 0 ' another name of None
+        NotSet = 0 ' another name of None
+        NotDefined = 0 ' another name of None
         None = 0
-        Undefined = None
-        Non_Specified = None
-        NotSet = None
-        NotDefined = None
         OU = 1
-        OrganizationalUnit = OU
-        OrganizationUnit = OU
-        OU_OrganizationalUnit = OU
-        OrgUnit = OU
-        OUnit = OU
+        OrganizationUnit = 1 ' another name of OU
+        OU_OrganizationalUnit = 1 ' another name of OU
+        OrgUnit = 1 ' another name of OU
+        OrganizationalUnit = 1 ' another name of OU
+        OUnit = 1 ' another name of OU
+        OrganizationalUnitFolder = 2 ' another name of OUFolder
+        OrganizationUnitFolder = 2 ' another name of OUFolder
+        OU_OrganizationalUnitFolder = 2 ' another name of OUFolder
         OUFolder = 2
-        OrganizationalUnitFolder = OUFolder
-        OrganizationUnitFolder = OUFolder
-        OU_OrganizationalUnitFolder = OUFolder
-        OU_FOLDER = OUFolder
-        OrgFolder = OUFolder
-        OUnitFolder = OUFolder
+        OU_FOLDER = 2 ' another name of OUFolder
+        OrgFolder = 2 ' another name of OUFolder
+        OUnitFolder = 2 ' another name of OUFolder
+        File_ = 3 ' another name of File
         File = 3
-        File_ = File
-        NodeFILE = File
+        NodeFILE = 3 ' another name of File
         FileFolder = 4
-        FILE_FOLDER = FileFolder
-        tFileFolder = FileFolder
+        FILE_FOLDER = 4 ' another name of FileFolder
+        tFileFolder = 4 ' another name of FileFolder
+        DocumentNode = 5 ' another name of Document
+        tDocument = 5 ' another name of Document
         Document = 5
-        DocumentNode = Document
-        tDocument = Document
-        Doc = Document
+        Doc = 5 ' another name of Document
         SmartOrganizer = 6
         RootNode = 7
         DAELingUserNode = 8
@@ -71,8 +73,8 @@ Namespace Fundamentals.Enums
         EmailFolder = 39
         EMailInbox = 40
         EMailInboxSaveMessage = 41
+        ShortCutFile = 42 ' another name of FileShortCut
         FileShortCut = 42
-        ShortCutFile = FileShortCut
         FileCollector = 43
         Department = 44
         ArchiveCabinet = 45
@@ -82,7 +84,7 @@ Namespace Fundamentals.Enums
         JournalItem = 49
         SavedSearch = 50
         Favourite = 51
-        Favorite = Favourite
+        Favorite = 51 ' another name of Favourite
         FormFolder = 52
         Task = 53
         Contact = 54
@@ -96,7 +98,7 @@ Namespace Fundamentals.Enums
         WorkFlow = 62
         Icons = 63
         DocumentShortcut = 64
-        ShortCutDocument = DocumentShortcut
+        ShortCutDocument = 64 ' another name of DocumentShortcut
         LinkedPicture = 65
         Journal = 66
         SignableDocument = 67
@@ -168,8 +170,8 @@ Namespace Fundamentals.Enums
         Subordinate = 133
         FolderForAllFiles = 134
         FavouriteFolder = 135
-        FavoriteFolder = FavouriteFolder
-        FavouritesFolder = FavouriteFolder
+        FavouritesFolder = 135 ' another name of FavouriteFolder
+        FavoriteFolder = 135 ' another name of FavouriteFolder
         tFileFolderDocument = 136
         tFolderFolder = 137
         tNativeDoc = 138
@@ -189,7 +191,7 @@ Namespace Fundamentals.Enums
         Organizer = 152
         MailBox = 153
         Email = 154
-        E_Mail = Email
+        E_Mail = 154 ' another name of Email
         MailConversation = 155
         WorkflowForm = 156
         OrganizerItem = 157

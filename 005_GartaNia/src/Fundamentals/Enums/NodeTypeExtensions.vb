@@ -1,13 +1,14 @@
 Imports GartaNia.Fundamentals.Enums
 
 Namespace Fundamentals.Enums
-Public NotInheritable Class NodeTypeExtensions
+Public Module NodeTypeExtensions
 
     ''' <summary>
     ''' Swaps File and FileFolder so they trade places when sorted by type. All other node types
     ''' pass through unchanged.
     ''' </summary>
-    Public Shared Function CorrectedNodeTypeForSorting(nodeType As NodeType) As NodeType
+    <System.Runtime.CompilerServices.Extension()>
+    Public Function CorrectedNodeTypeForSorting(nodeType As NodeType) As NodeType
         Select Case nodeType
             Case NodeType.File
                 Return NodeType.FileFolder
@@ -20,5 +21,5 @@ Public NotInheritable Class NodeTypeExtensions
 
         Return nodeType
     End Function
-End Class
+End Module
 End Namespace

@@ -4,39 +4,41 @@ Namespace Fundamentals.Enums
     ''' "PredeterminedDate(type,period)" condition text). The numbers follow the order in which both
     ''' evaluators list the cases. The search texts name the same dates differently; those names
     ''' are other names of the same values, matched by what each evaluator computes.
+    ''' Within one value the names stand in the order that makes ToString (under Mono) give the main name,
+    ''' the one without the "another name of" remark; adding members can change that, so check it again.
     ''' </summary>
     Public Enum PredeterminedDate
         Today = 0
         Tomorrow = 1
-        Tommorow = Tomorrow
+        Tommorow = 1 ' another name of Tomorrow
         Yesterday = 2
+        DaysAgo = 3 ' another name of XDaysAgo
         XDaysAgo = 3
-        DaysAgo = XDaysAgo
-        TodayMinDays = XDaysAgo
+        TodayMinDays = 3 ' another name of XDaysAgo
         XDaysFromNow = 4
-        InDays = XDaysFromNow
-        TodayPlusDays = XDaysFromNow
+        InDays = 4 ' another name of XDaysFromNow
+        TodayPlusDays = 4 ' another name of XDaysFromNow
+        YearFirstDay = 5 ' another name of ThisYear
         ThisYear = 5
-        YearFirstDay = ThisYear
+        QuarterFirstDay = 6 ' another name of ThisQuarter
         ThisQuarter = 6
-        QuarterFirstDay = ThisQuarter
+        CurrentWeekFirstDay = 7 ' another name of ThisWeek
         ThisWeek = 7
-        CurrentWeekFirstDay = ThisWeek
+        NextWeek = 8 ' another name of ThisWorkWeek
         ThisWorkWeek = 8
-        NextWeek = ThisWorkWeek
-        NextWeekFirstDay = ThisWorkWeek
+        NextWeekFirstDay = 8 ' another name of ThisWorkWeek
         YearEnd = 9
-        LastYear = YearEnd
-        YearLastDay = YearEnd
+        LastYear = 9 ' another name of YearEnd
+        YearLastDay = 9 ' another name of YearEnd
+        LastQuarter = 10 ' another name of QuarterEnd
         QuarterEnd = 10
-        LastQuarter = QuarterEnd
-        QuarterLastDay = QuarterEnd
+        QuarterLastDay = 10 ' another name of QuarterEnd
+        ThisMonth = 11 ' another name of WeekEnd
+        CurrentWeekLastDay = 11 ' another name of WeekEnd
         WeekEnd = 11
-        ThisMonth = WeekEnd
-        CurrentWeekLastDay = WeekEnd
+        NextMonth = 12 ' another name of WorkweekEnd
         WorkweekEnd = 12
-        NextMonth = WorkweekEnd
-        NextWeekLastDay = WorkweekEnd
+        NextWeekLastDay = 12 ' another name of WorkweekEnd
         ExactDate = 13
     End Enum
 End Namespace

@@ -6,6 +6,6 @@ Namespace Fundamentals.Enums
     Public Enum RowOperators
         [AND] = 1
         [OR] = 2
-        ORR = [OR]
+        ORR = 2 ' another name of OR
     End Enum
 End Namespace

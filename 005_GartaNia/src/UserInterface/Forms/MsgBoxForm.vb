@@ -56,6 +56,17 @@ Public Class MsgBoxForm
         CloseCurrentTab = 28
         CloseAllTabs = 29
 
+        ' Further members that callers use, numbered after the last value in order of first use.
+        OpenPublishedVersionAsReadOnly = 30
+        OpenDraftVersionAsReadOnly = 31
+        CheckOutForEditing = 32
+        NoAction = 33
+        CompanyMerge = 34
+        ContactAttachBasePerson = 35
+        NONE = 36
+        Unknown = 37
+        ChooseLocation = 38
+        ContinueWithoutDocumentsTest = 39
     End Enum
 
 End Class

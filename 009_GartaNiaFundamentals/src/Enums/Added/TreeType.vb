@@ -1,32 +1,33 @@
 Namespace Enums
     ''' <summary>
-    ''' Kind of tree a tree view shows; written from the members its callers name.
+    ''' Kind of tree a tree view shows; written from the members its callers name. Browse is 0,
+    ''' the value the tree loaders take when no tree type is given.
     ''' </summary>
     Public Enum TreeType
+        Browse = 0
         Undefined = 0
-        None = 1
-        AddToSendQueue = 2
-        AddressFormat = 3
-        AddressType = 4
-        AdministrationAddressBook = 5
-        AdministrationDocumentsAndFiles = 6
-        Agenda = 7
-        AgendaCommitteeGroups = 8
-        AgendaCommitteeMembers = 9
-        AgendaFolderMove = 10
-        AgendaItemBuyerSelect = 11
-        AgendaItemTemplates = 12
-        AgendaMove = 13
-        AgendaPublishing = 14
-        AgendaPublishingExternal = 15
-        AgendaRepetitionContinueOnFileSelect = 16
-        AgendaRepetitionContinueOnFileWithCustomerOUSelect = 17
-        AgendaTemplateFolderSelect = 18
-        AgendaTree = 19
-        ArchiveSelect = 20
-        AutomaticFileCreationRootFolder = 21
-        Base = 22
-        Browse = 23
+        None = 2
+        AddToSendQueue = 3
+        AddressFormat = 4
+        AddressType = 5
+        AdministrationAddressBook = 6
+        AdministrationDocumentsAndFiles = 7
+        Agenda = 8
+        AgendaCommitteeGroups = 9
+        AgendaCommitteeMembers = 10
+        AgendaFolderMove = 11
+        AgendaItemBuyerSelect = 12
+        AgendaItemTemplates = 13
+        AgendaMove = 14
+        AgendaPublishing = 15
+        AgendaPublishingExternal = 16
+        AgendaRepetitionContinueOnFileSelect = 17
+        AgendaRepetitionContinueOnFileWithCustomerOUSelect = 18
+        AgendaTemplateFolderSelect = 19
+        AgendaTree = 20
+        ArchiveSelect = 21
+        AutomaticFileCreationRootFolder = 22
+        Base = 23
         CaseFileFolderArchive = 24
         Config = 25
         ContactType = 26
@@ -133,5 +134,6 @@ Namespace Enums
         TextTemplateFolderSelect = 127
         UserDefinedMenu = 128
         UserTree = 129
+        General = 130
     End Enum
 End Namespace

@@ -83,5 +83,58 @@ Namespace Model.AddressBook
             Return FromXml(provider, currentElement)
         End Function
 
+        Public Shared Function LoadById(ByVal provider As Provider, addressTypeId As Integer) As GartaNia.Fundamentals.Model.AddressBook.AddressType
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.AddressType.LoadById(addressTypeId)
+        End Function
+
+        Public Shared Function LoadAll(ByVal provider As Provider, translateLabels As Boolean) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.AddressBook.AddressType)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.AddressType.LoadAll(translateLabels)
+        End Function
+
+        Public Shared Function LoadByTableId(ByVal provider As Provider, ByVal tableId As TableId) As GartaNiaObjectList(Of Model.AddressBook.AddressType)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.AddressType.LoadByTableId(tableId)
+        End Function
+
+        Public Shared Sub Delete(ByVal provider As Provider, addressTypeId As Integer)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            provider.AddressType.Delete(addressTypeId)
+        End Sub
+
+        Public Shared Function Save(ByVal provider As Provider, addressType As GartaNia.Fundamentals.Model.AddressBook.AddressType) As Integer
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.AddressType.Save(addressType)
+        End Function
+
+        Public Function Save() As Integer
+            Return Provider.AddressType.Save(Me)
+        End Function
+
+        Public Shared Function CheckName(ByVal provider As Provider, Id As Integer, name As String) As Boolean
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.AddressType.CheckName(Id, name)
+        End Function
+
+        Public Shared Function CheckOutlookType(ByVal provider As Provider, id As Integer, type As Model.AddressBook.AddressType.OutlookAddressType, onShowBitMask As Integer) As Boolean
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.AddressType.CheckOutlookType(id, type, onShowBitMask)
+        End Function
+
+        Public Shared Function InUse(ByVal provider As Provider, addressTypeId As Integer) As Boolean
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.AddressType.InUse(addressTypeId)
+        End Function
+
+        Public Shared Function LoadAddressTypeByOutlookAlias(ByVal provider As Provider, outlookAddressType As GartaNia.Fundamentals.Model.AddressBook.AddressType.OutlookAddressType, tableId As GartaNia.Fundamentals.Enums.TableId) As GartaNia.Fundamentals.Model.AddressBook.AddressType
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.AddressType.LoadAddressTypeByOutlookAlias(outlookAddressType, tableId)
+        End Function
+
+        Public Shared Sub SaveList(ByVal provider As Provider, addressTypeList As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.AddressBook.AddressType))
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            provider.AddressType.SaveList(addressTypeList)
+        End Sub
     End Class
 End Namespace

@@ -461,7 +461,7 @@ Namespace Model.AddressBook
 
         Private _ApplicationName As String
 
-        Public Property ApplicationName() As String
+        Public Property ApplicationName() As String Implements Interfaces.IAddigionalLogArgumentsSupport.ApplicationName
             Get
                 Return _ApplicationName
             End Get
@@ -472,7 +472,7 @@ Namespace Model.AddressBook
 
         Private _SourceId As Integer = 0
 
-        Public Property SourceId() As Integer
+        Public Property SourceId() As Integer Implements Interfaces.IAddigionalLogArgumentsSupport.SourceId
             Get
                 Return _SourceId
             End Get
@@ -580,7 +580,7 @@ Namespace Model.AddressBook
 
         Private _CustomData As String = ""
 
-        Public Property CustomData() As String
+        Public Property CustomData() As String Implements ICustomData.CustomData
             Get
                 Return _CustomData
             End Get
@@ -654,7 +654,7 @@ Namespace Model.AddressBook
             End Get
         End Property
 
-        Public Property PartList As GartaNiaObjectList(Of Model.Part.Part)
+        Public Property PartList As GartaNiaObjectList(Of Model.Part.Part) Implements Interfaces.IObjectWithParts.PartList
             Get
                 ' Always asks for a provider load, so reading PartList on a stored contact can hit
                 ' the data store.
@@ -2818,19 +2818,19 @@ Namespace Model.AddressBook
         ''' </summary>
         Private Shared Function GetABFunction(ByVal generalFunction As GartaNia.Fundamentals.Enums.Function) As GartaNia.Fundamentals.Enums.Function
             Select Case generalFunction
-                Case [Function].AddressBook_Create
-                    Return [Function].AB_ModifyContacts
-                Case [Function].AddressBook_Edit
-                    Return [Function].AB_ModifyContacts
-                Case [Function].AddressBook_Delete
-                    Return [Function].AB_DeleteContacts
+                Case GartaNia.Fundamentals.Enums.Function.AddressBook_Create
+                    Return GartaNia.Fundamentals.Enums.Function.AB_ModifyContacts
+                Case GartaNia.Fundamentals.Enums.Function.AddressBook_Edit
+                    Return GartaNia.Fundamentals.Enums.Function.AB_ModifyContacts
+                Case GartaNia.Fundamentals.Enums.Function.AddressBook_Delete
+                    Return GartaNia.Fundamentals.Enums.Function.AB_DeleteContacts
                 ' Merging removes a contact, so it needs the delete right.
-                Case [Function].AddressBook_Merge
-                    Return [Function].AB_DeleteContacts
-                Case [Function].General_ContactTypeEdit
-                    Return [Function].AB_ModifyContacts
-                Case [Function].AB_ModifyContacts, [Function].AB_DeleteContacts, [Function].AB_ViewContacts, _
-                    [Function].AB_DisableContacts, [Function].AB_EnableContacts, [Function].AB_ViewDisabledContacts, [Function].AB_ViewContactsProperties
+                Case GartaNia.Fundamentals.Enums.Function.AddressBook_Merge
+                    Return GartaNia.Fundamentals.Enums.Function.AB_DeleteContacts
+                Case GartaNia.Fundamentals.Enums.Function.General_ContactTypeEdit
+                    Return GartaNia.Fundamentals.Enums.Function.AB_ModifyContacts
+                Case GartaNia.Fundamentals.Enums.Function.AB_ModifyContacts, GartaNia.Fundamentals.Enums.Function.AB_DeleteContacts, GartaNia.Fundamentals.Enums.Function.AB_ViewContacts, _
+                    GartaNia.Fundamentals.Enums.Function.AB_DisableContacts, GartaNia.Fundamentals.Enums.Function.AB_EnableContacts, GartaNia.Fundamentals.Enums.Function.AB_ViewDisabledContacts, GartaNia.Fundamentals.Enums.Function.AB_ViewContactsProperties
                     Return generalFunction
                 Case Else
                     ' Unmapped functions yield the default (zero) Function value, and
@@ -2845,7 +2845,7 @@ Namespace Model.AddressBook
         ''' </summary>
         Private Shared Function NeedCheckFunctionInModulePermissions(ByVal generalFunction As GartaNia.Fundamentals.Enums.Function) As Boolean
             Select Case generalFunction
-                Case [Function].AddressBook_ZipCodeMaintain, [Function].AddressBook_ZipCodeCreateOnTheFly, [Function].AddressBook_ContactPositionMaintenance, [Function].AddressBook_ManageABSetup, [Function].AB_ViewContactsProperties
+                Case GartaNia.Fundamentals.Enums.Function.AddressBook_ZipCodeMaintain, GartaNia.Fundamentals.Enums.Function.AddressBook_ZipCodeCreateOnTheFly, GartaNia.Fundamentals.Enums.Function.AddressBook_ContactPositionMaintenance, GartaNia.Fundamentals.Enums.Function.AddressBook_ManageABSetup, GartaNia.Fundamentals.Enums.Function.AB_ViewContactsProperties
                     Return False
                 Case Else
                     Return True
@@ -2863,19 +2863,19 @@ Namespace Model.AddressBook
                     Return False
                 Else
 
-                    Dim allEnumFunction As List(Of [Function]) = Permission.ABFunction.GetAllEnumsFunctions()
+                    Dim allEnumFunction As List(Of GartaNia.Fundamentals.Enums.Function) = Permission.ABFunction.GetAllEnumsFunctions()
                     Dim permissionGranted As Boolean = True
 
                     ' Every AB function except AB_ViewContacts first requires the view right.
-                    If allEnumFunction.Contains(generalFunction) And generalFunction <> [Function].AB_ViewContacts Then
-                        permissionGranted = aBPermission.HasPermission([Function].AB_ViewContacts)
+                    If allEnumFunction.Contains(generalFunction) And generalFunction <> GartaNia.Fundamentals.Enums.Function.AB_ViewContacts Then
+                        permissionGranted = aBPermission.HasPermission(GartaNia.Fundamentals.Enums.Function.AB_ViewContacts)
                     End If
                     ' For AddressBook_Edit, the result is taken from AB_ViewContactsProperties,
                     ' replacing the view check above.
-                    If generalFunction = [Function].AddressBook_Edit Then
-                        permissionGranted = aBPermission.HasPermission([Function].AB_ViewContactsProperties)
+                    If generalFunction = GartaNia.Fundamentals.Enums.Function.AddressBook_Edit Then
+                        permissionGranted = aBPermission.HasPermission(GartaNia.Fundamentals.Enums.Function.AB_ViewContactsProperties)
                     End If
-                    Dim abFunction As [Function] = GetABFunction(generalFunction)
+                    Dim abFunction As GartaNia.Fundamentals.Enums.Function = GetABFunction(generalFunction)
                     ' The mapped right from GetABFunction must also be granted.
                     permissionGranted = permissionGranted AndAlso aBPermission.HasPermission(abFunction)
                     Return permissionGranted
@@ -2894,7 +2894,7 @@ Namespace Model.AddressBook
             End If
         End Function 'HasABPermission
 
-        Public Sub SaveParts(ByVal parts As GartaNiaObjectList(Of Model.Part.Part))
+        Public Sub SaveParts(ByVal parts As GartaNiaObjectList(Of Model.Part.Part)) Implements Interfaces.IObjectWithParts.SaveParts
 
             ' Replaces the whole part list and saves at once with discardAnotherUserChanges True,
             ' so changes saved meanwhile by another user are overwritten. Provider feedback is
@@ -3443,7 +3443,7 @@ Namespace Model.AddressBook
                     End If
                 Next
                 If hasDuplicate Then
-                    Dim sb As New Text.StringBuilder
+                    Dim sb As New System.Text.StringBuilder
                     Dim totalCountOfDuplicates As Integer = 0
                     Dim duplicateCount As Integer = 0
                     For Each pair As KeyValuePair(Of Integer, Integer) In contactIdCount
@@ -3482,7 +3482,7 @@ Namespace Model.AddressBook
 
                 Next
                 If hasWrongContact Then
-                    Dim msgWrongContacts As New Text.StringBuilder
+                    Dim msgWrongContacts As New System.Text.StringBuilder
                     Dim totalCountWrongContacts As Integer = 0
                     For Each message As String In contactsIssue
                         msgWrongContacts.AppendLine(message)

@@ -82,5 +82,58 @@ Namespace Model.AddressBook
             Return FromXml(provider, currentElement)
         End Function
 
+        Public Shared Function LoadById(ByVal provider As Provider, EmailAddressTypeId As Integer) As GartaNia.Fundamentals.Model.AddressBook.EmailAddressType
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.EmailAddressType.LoadById(EmailAddressTypeId)
+        End Function
+
+        Public Shared Function LoadAll(ByVal provider As Provider, translateLabels As Boolean) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.AddressBook.EmailAddressType)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.EmailAddressType.LoadAll(translateLabels)
+        End Function
+
+        Public Shared Function LoadByTableId(ByVal provider As Provider, ByVal tableId As TableId) As GartaNiaObjectList(Of Model.AddressBook.EmailAddressType)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.EmailAddressType.LoadByTableId(tableId)
+        End Function
+
+        Public Shared Sub Delete(ByVal provider As Provider, emailAddressTypeId As Integer)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            provider.EmailAddressType.Delete(emailAddressTypeId)
+        End Sub
+
+        Public Shared Function Save(ByVal provider As Provider, emailAddressType As GartaNia.Fundamentals.Model.AddressBook.EmailAddressType) As Integer
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.EmailAddressType.Save(emailAddressType)
+        End Function
+
+        Public Function Save() As Integer
+            Return Provider.EmailAddressType.Save(Me)
+        End Function
+
+        Public Shared Sub SaveList(ByVal provider As Provider, emailAddressTypeList As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.AddressBook.EmailAddressType))
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            provider.EmailAddressType.SaveList(emailAddressTypeList)
+        End Sub
+
+        Public Shared Function CheckName(ByVal provider As Provider, id As Integer, name As String) As Boolean
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.EmailAddressType.CheckName(id, name)
+        End Function
+
+        Public Shared Function CheckOutlookType(ByVal provider As Provider, id As Integer, type As Model.AddressBook.EmailAddressType.OutlookEmailAddressType, onShowBitMask As Integer) As Boolean
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.EmailAddressType.CheckOutlookType(id, type, onShowBitMask)
+        End Function
+
+        Public Shared Function InUse(ByVal provider As Provider, emailAddressTypeId As Integer) As Boolean
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.EmailAddressType.InUse(emailAddressTypeId)
+        End Function
+
+        Public Shared Function LoadEmailAddressTypeByOutlookAlias(ByVal provider As Provider, outlookEmailAddressType As GartaNia.Fundamentals.Model.AddressBook.EmailAddressType.OutlookEmailAddressType, tableId As GartaNia.Fundamentals.Enums.TableId) As GartaNia.Fundamentals.Model.AddressBook.EmailAddressType
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.EmailAddressType.LoadEmailAddressTypeByOutlookAlias(outlookEmailAddressType, tableId)
+        End Function
     End Class
 End Namespace

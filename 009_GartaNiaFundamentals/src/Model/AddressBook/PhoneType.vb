@@ -86,5 +86,58 @@ Namespace Model.AddressBook
             Return FromXml(provider, currentElement)
         End Function
 
+        Public Shared Function LoadById(ByVal provider As Provider, PhoneTypeId As Integer) As GartaNia.Fundamentals.Model.AddressBook.PhoneType
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.PhoneType.LoadById(PhoneTypeId)
+        End Function
+
+        Public Shared Function LoadAll(ByVal provider As Provider, translateLabels As Boolean) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.AddressBook.PhoneType)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.PhoneType.LoadAll(translateLabels)
+        End Function
+
+        Public Shared Function LoadByTableId(ByVal provider As Provider, ByVal tableId As TableId) As GartaNiaObjectList(Of Model.AddressBook.PhoneType)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.PhoneType.LoadByTableId(tableId)
+        End Function
+
+        Public Shared Sub Delete(ByVal provider As Provider, phoneTypeId As Integer)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            provider.PhoneType.Delete(phoneTypeId)
+        End Sub
+
+        Public Shared Function Save(ByVal provider As Provider, phoneType As GartaNia.Fundamentals.Model.AddressBook.PhoneType) As Integer
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.PhoneType.Save(phoneType)
+        End Function
+
+        Public Function Save() As Integer
+            Return Provider.PhoneType.Save(Me)
+        End Function
+
+        Public Shared Sub SaveList(ByVal provider As Provider, phoneTypeList As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.AddressBook.PhoneType))
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            provider.PhoneType.SaveList(phoneTypeList)
+        End Sub
+
+        Public Shared Function InUse(ByVal provider As Provider, phoneTypeId As Integer) As Boolean
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.PhoneType.InUse(phoneTypeId)
+        End Function
+
+        Public Shared Function CheckName(ByVal provider As Provider, phoneTypeId As Integer, Name As String) As Boolean
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.PhoneType.CheckName(phoneTypeId, Name)
+        End Function
+
+        Public Shared Function CheckOutlookType(ByVal provider As Provider, id As Integer, type As Model.AddressBook.PhoneType.OutlookPhoneType, onShowBitMask As Integer) As Boolean
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.PhoneType.CheckOutlookType(id, type, onShowBitMask)
+        End Function
+
+        Public Shared Function LoadPhoneTypeByOutlookAlias(ByVal provider As Provider, outlookPhoneType As Model.AddressBook.PhoneType.OutlookPhoneType, tableId As GartaNia.Fundamentals.Enums.TableId) As GartaNia.Fundamentals.Model.AddressBook.PhoneType
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.PhoneType.LoadPhoneTypeByOutlookAlias(outlookPhoneType, tableId)
+        End Function
     End Class
 End Namespace

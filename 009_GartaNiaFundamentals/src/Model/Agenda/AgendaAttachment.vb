@@ -132,12 +132,12 @@ Namespace Model.Agenda
       End Set
     End Property
 
-    Private _DocumentType As DocumentType
-    Public Property DocumentType As DocumentType
+    Private _DocumentType As Enums.DocumentType
+    Public Property DocumentType As Enums.DocumentType
       Get
         Return _DocumentType
       End Get
-      Set(ByVal value As DocumentType)
+      Set(ByVal value As Enums.DocumentType)
         _DocumentType = value
       End Set
     End Property

@@ -154,7 +154,7 @@ Namespace Model.Agenda
             Get
                 ' Any of three checks marks the value as unset. The default Date is already below
                 ' SqlDateTime.MinValue, so it always counts as unfilled.
-                If (General.MIN_DATE >= Me.MeetingStart) Then
+                If (GartaNia.Fundamentals.General.MIN_DATE >= Me.MeetingStart) Then
                     Return False
                 End If
                 If (IsEmptyDate(Me.MeetingStart)) Then
@@ -170,12 +170,12 @@ Namespace Model.Agenda
 
         Public Property MeetingStartLocalTime As Date
             Get
-                ' DateTime.ToLocalTime treats an Unspecified kind as UTC and returns a Local kind
+                ' System.DateTime.ToLocalTime treats an Unspecified kind as UTC and returns a Local kind
                 ' unchanged.
                 Return Me.MeetingStart.ToLocalTime
             End Get
             Set(value As Date)
-                ' DateTime.ToUniversalTime treats an Unspecified kind as local time and passes a
+                ' System.DateTime.ToUniversalTime treats an Unspecified kind as local time and passes a
                 ' Utc kind through unchanged.
                 Dim value_in_UTC = value.ToUniversalTime
                 Me.MeetingStart = value_in_UTC

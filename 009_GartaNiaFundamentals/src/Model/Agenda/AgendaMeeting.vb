@@ -94,7 +94,7 @@ Namespace Model.Agenda
       Get
         ' Any one of three markers means "not set": General.MIN_DATE or earlier, a date that
         ' Functions.DateTime.IsEmptyDate reports as empty, or SqlDateTime.MinValue or earlier.
-        If Start <= General.MIN_DATE Then Return False
+        If Start <= GartaNia.Fundamentals.General.MIN_DATE Then Return False
         If Functions.DateTime.IsEmptyDate(Start) Then Return False
         If Start <= SqlTypes.SqlDateTime.MinValue.Value Then Return False
         Return True
@@ -138,7 +138,7 @@ Namespace Model.Agenda
 
     Public ReadOnly Property IsEndedTimeFilled As Boolean
       Get
-        If Ended <= General.MIN_DATE Then Return False
+        If Ended <= GartaNia.Fundamentals.General.MIN_DATE Then Return False
         If Functions.DateTime.IsEmptyDate(Ended) Then Return False
         If Ended <= SqlTypes.SqlDateTime.MinValue.Value Then Return False
         Return True

@@ -130,7 +130,7 @@ Namespace Model.Alert
 
         ' 0 is the failure value, returned for a date that fails the check or for a delay outside
         ' 1-999.
-        If Not General.IsDateAsIntRealDate(dateAsIntOfExpire) Then
+        If Not GartaNia.Fundamentals.General.IsDateAsIntRealDate(dateAsIntOfExpire) Then
           Return complexDataAsIntOfExpireAndDelayToExpire
         End If
 
@@ -163,8 +163,8 @@ Namespace Model.Alert
 
         ' The bounds are OLE Automation day numbers from ToOADate, converted from Double to
         ' Integer.
-        Dim minValueDateAsInt As Integer = General.MIN_DATE_2DIGIT_YEAR.ToOADate
-        Dim maxValueDateAsInt As Integer = General.MAX_REAL_DATE.ToOADate
+        Dim minValueDateAsInt As Integer = GartaNia.Fundamentals.General.MIN_DATE_2DIGIT_YEAR.ToOADate
+        Dim maxValueDateAsInt As Integer = GartaNia.Fundamentals.General.MAX_REAL_DATE.ToOADate
 
         ' Example: 19441017876 is a too large number to hold any original value from the Complex number.
         ' Original value can be anything between:

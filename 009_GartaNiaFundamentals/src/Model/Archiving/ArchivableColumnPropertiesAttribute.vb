@@ -11,7 +11,7 @@ Namespace Model.Archiving
 
 #Region "ctor + properties"
 
-    Public Sub New(name As String, columnId As String, type As String, typeOriginal As String, defaultValue As String, nullable As Boolean, description As String, functionalDescription As String)
+    Public Sub New(name As String, columnId As String, type As String, typeOriginal As String, defaultValue As String, nullable As Boolean, description As String, Optional functionalDescription As String = "")
       Me.Name = name
       Me.ColumnId = columnId
       Me.Type = type

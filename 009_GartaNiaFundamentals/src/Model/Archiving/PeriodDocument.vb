@@ -300,7 +300,7 @@ Namespace Model.Archiving
         ''' <returns></returns>
         Public ReadOnly Property LastTouched_LocalTime As Date
             Get
-                ' DateTime.ToLocalTime treats a value whose Kind is Unspecified as UTC and leaves
+                ' System.DateTime.ToLocalTime treats a value whose Kind is Unspecified as UTC and leaves
                 ' a Local value unchanged. The result depends on the Kind that LastTouched
                 ' carries.
                 Return _LastTouched.ToLocalTime()
@@ -468,20 +468,20 @@ Namespace Model.Archiving
             End Get
         End Property
         ''' <summary>
-        ''' Returns the DateTime.
+        ''' Returns the System.DateTime.
         ''' </summary>
         ''' <returns></returns>
-        Public ReadOnly Property DateConverted() As DateTime
+        Public ReadOnly Property DateConverted() As System.DateTime
             Get
-                Dim dt As DateTime
+                Dim dt As System.DateTime
 
-                ' The DateTime constructor throws for an impossible date, such as Year 0 on an
+                ' The System.DateTime constructor throws for an impossible date, such as Year 0 on an
                 ' unloaded entry, Month 13, or Day 30 with Month 2. The catch then substitutes the
                 ' current local time, so such an entry reports today's date rather than failing.
                 Try
-                    dt = New DateTime(Year, Month, Day)
+                    dt = New System.DateTime(Year, Month, Day)
                 Catch ex As Exception
-                    dt = DateTime.Now
+                    dt = System.DateTime.Now
                 End Try
 
                 Return dt
@@ -495,12 +495,12 @@ Namespace Model.Archiving
         Public ReadOnly Property DateConvertedString As String
             Get
 
-                Dim dt As DateTime
+                Dim dt As System.DateTime
 
                 ' The fallback here differs from DateConverted: an impossible date gives an empty
                 ' string, not today. ToShortDateString formats with the current culture.
                 Try
-                    dt = New DateTime(Year, Month, Day)
+                    dt = New System.DateTime(Year, Month, Day)
                     Return dt.ToShortDateString()
                 Catch ex As Exception
                     Return String.Empty

@@ -904,7 +904,7 @@ Namespace Model.Archiving
 			' LoadForArchiving returns Nothing, the load is tried again on the next call. Assign
 			' Nothing to CustomFieldSharedList to force a fresh load.
 			If CustomFieldSharedList Is Nothing Then
-				CustomFieldSharedList = Field.LoadForArchiving(Provider, ArchivingFieldUsage.OnProjects)
+				CustomFieldSharedList = GartaNia.Fundamentals.Model.MetaForms.Field.LoadForArchiving(Provider, ArchivingFieldUsage.OnProjects)
 			End If
 		End Sub
 
@@ -917,7 +917,7 @@ Namespace Model.Archiving
 			' With no field list loaded, no custom columns are written and the table keeps only
 			' its fixed columns.
 			If CustomFieldSharedList IsNot Nothing Then
-				For Each currentMetaField As Field In CustomFieldSharedList
+				For Each currentMetaField As GartaNia.Fundamentals.Model.MetaForms.Field In CustomFieldSharedList
 
 					' Custom column names continue after the fixed ones. With NextColumnIndex 16
 					' and three custom fields, the names are c16, c17 and c18. Every custom column
@@ -944,7 +944,7 @@ Namespace Model.Archiving
 			Dim columnElementCounter As Integer = 0
 
 			If CustomFieldSharedList IsNot Nothing Then
-				For Each currentMetaField As Field In CustomFieldSharedList
+				For Each currentMetaField As GartaNia.Fundamentals.Model.MetaForms.Field In CustomFieldSharedList
 					' This must number and order the columns exactly as CustomColumnsToXsd does.
 					' Both walk the same shared list from NextColumnIndex, so the schema and the
 					' column metadata pair up by name. The field's Name and Description become the
@@ -985,12 +985,12 @@ Namespace Model.Archiving
 					Dim customFieldExtractor = New FieldExtractor(provider, ret.FileId, TableId.File, Globalization.CultureInfo.CurrentCulture.Name, True, False, CustomFieldSharedList)
 					' A new dictionary is built for each file, so values from a previously loaded
 					' file never carry over.
-					.CustomFieldDictionary = New Dictionary(Of Field, String)
+					.CustomFieldDictionary = New Dictionary(Of GartaNia.Fundamentals.Model.MetaForms.Field, String)
 					' The list is walked from its last field to its first, so each field is read
 					' exactly once. Dictionary.Add throws ArgumentException if the shared list
 					' yields two equal Field keys, so a field listed twice stops the whole load.
 					For index As Integer = CustomFieldSharedList.Count - 1 To 0 Step -1
-						Dim customField As Field = CustomFieldSharedList(index)
+						Dim customField As GartaNia.Fundamentals.Model.MetaForms.Field = CustomFieldSharedList(index)
 						Dim fieldValue = customFieldExtractor.GetCustomFieldValue(customField.Name)
 						.CustomFieldDictionary.Add(customField, fieldValue)
 					Next

@@ -814,7 +814,7 @@ Namespace Model.Configuration
     ''' </summary>
     Public Class TextExtractionConfiguration
 
-        Inherits Model.Configuration
+        Inherits Model.Configuration.Configuration
         Implements ISleep, IServicePriority
 
         Friend Sub New(provider As Provider)

@@ -74,7 +74,7 @@ Public Class ConversationLoadingInfo
     ''' <summary>
     ''' General.MAX_DATE plays the same sentinel role for dates; values below it count as set.
     ''' </summary>
-    Private _MinimalDateInBunch As Date = General.MAX_DATE
+    Private _MinimalDateInBunch As Date = GartaNia.Fundamentals.General.MAX_DATE
     Public Property MinimalDateInBunch As Date
         Get
             Return _MinimalDateInBunch
@@ -128,7 +128,7 @@ Public Class ConversationLoadingInfo
         If MinimalConversationIdInBunch < Integer.MaxValue Then
             SetAttribute(myRoot, "mCIIB", MinimalConversationIdInBunch)
         End If
-        If MinimalDateInBunch < General.MAX_DATE Then
+        If MinimalDateInBunch < GartaNia.Fundamentals.General.MAX_DATE Then
             SetAttribute(myRoot, "mDIB", MinimalDateInBunch)
         End If
         If Not String.IsNullOrEmpty(FeedBackMessage) Then
@@ -248,7 +248,7 @@ Public Class ConversationLoadingInfo
         If MinimalConversationIdInBunch < Integer.MaxValue Then
             SetAttribute(rootElement, "mCIIB", MinimalConversationIdInBunch)
         End If
-        If MinimalDateInBunch < General.MAX_DATE Then
+        If MinimalDateInBunch < GartaNia.Fundamentals.General.MAX_DATE Then
             SetAttribute(rootElement, "mDIB", MinimalDateInBunch)
         End If
         If Not String.IsNullOrEmpty(FeedBackMessage) Then

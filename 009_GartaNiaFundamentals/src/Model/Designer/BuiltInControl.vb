@@ -654,7 +654,7 @@ Public Class BuiltInControl
 
   Private _CopyDocumentPartsToParent As Model.Setting.SettingDropDownItemNew = Model.Setting.SettingDropDownItemNew.UseSystemSetting
 
-  Public Property CopyDocumentPartsToParent As Model.Setting.SettingDropDownItemNew
+  Public Property CopyDocumentPartsToParent As Model.Setting.SettingDropDownItemNew Implements Interfaces.IXamlPartsPickers.CopyDocumentPartsToParent
     Get
       Return _CopyDocumentPartsToParent
     End Get
@@ -666,7 +666,7 @@ Public Class BuiltInControl
   ''' <summary>
   ''' The setter ignores its value; the result depends only on BuiltInField.
   ''' </summary>
-  Public Overloads Property SupportCopyPartsToParent As Boolean
+  Public Overloads Property SupportCopyPartsToParent As Boolean Implements Interfaces.IXamlPartsPickers.SupportCopyPartsToParent
     Get
       Select Case Me.BuiltInField
         Case Enums.Designer.BuiltInField.PartiesPart, Enums.Designer.BuiltInField.CurrencyPart
@@ -683,7 +683,7 @@ Public Class BuiltInControl
   ''' The setter ignores its value; only the two part kinds and ModelHistory map to
   ''' TableId.Document.
   ''' </summary>
-  Public Overloads Property PartTableId As Enums.TableId
+  Public Overloads Property PartTableId As Enums.TableId Implements Interfaces.IXamlPartsPickers.PartTableId
     Get
       Select Case Me.BuiltInField
         Case Enums.Designer.BuiltInField.PartiesPart,

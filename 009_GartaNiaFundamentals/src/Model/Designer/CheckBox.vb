@@ -55,7 +55,7 @@ Public Class CheckBox : Inherits XamlControl : Implements ISuperGridCellBinding
 
     Public Overrides ReadOnly Property FieldTypeLabel As String
         Get
-            Return Label.GetLabel("@designer_checkbox")
+            Return GartaNia.Fundamentals.Label.GetLabel("@designer_checkbox")
         End Get
     End Property
 
@@ -115,11 +115,11 @@ Public Class CheckBox : Inherits XamlControl : Implements ISuperGridCellBinding
 
             ' Empty slots are refilled on every read, so callers always get two non-empty labels.
             If String.IsNullOrEmpty(_CheckedArray(CheckedEnum.UncheckedItem)) Then
-                _CheckedArray(CheckedEnum.UncheckedItem) = Label.GetLabel("@General_Unchecked")
+                _CheckedArray(CheckedEnum.UncheckedItem) = GartaNia.Fundamentals.Label.GetLabel("@General_Unchecked")
             End If
 
             If String.IsNullOrEmpty(_CheckedArray(CheckedEnum.CheckedItem)) Then
-                _CheckedArray(CheckedEnum.CheckedItem) = Label.GetLabel("@General_Checked")
+                _CheckedArray(CheckedEnum.CheckedItem) = GartaNia.Fundamentals.Label.GetLabel("@General_Checked")
             End If
 
             Return _CheckedArray

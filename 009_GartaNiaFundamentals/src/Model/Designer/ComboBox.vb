@@ -94,7 +94,7 @@ Public Class ComboBox : Inherits XamlControl : Implements ISuperGridCellBinding
 
     Public Overrides ReadOnly Property FieldTypeLabel As String
         Get
-            Return Label.GetLabel("@designer_combobox")
+            Return GartaNia.Fundamentals.Label.GetLabel("@designer_combobox")
         End Get
     End Property
 

@@ -69,7 +69,7 @@ Public Class ContactSelector : Inherits XamlControl
 
     Public Overrides ReadOnly Property FieldTypeLabel As String
         Get
-            Return Label.GetLabel("@ContactList_ContactList")
+            Return GartaNia.Fundamentals.Label.GetLabel("@ContactList_ContactList")
         End Get
     End Property
 

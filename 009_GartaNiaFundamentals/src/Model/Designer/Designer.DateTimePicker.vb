@@ -741,7 +741,7 @@ Namespace Model.Designer
                 Dim parts As String() = serializedPropertyString.Split(New String() {PropertyDelimiter}, StringSplitOptions.None)
                 Dim partCount As Integer = parts.Count
                 If partCount = 2 Then
-                    Me.Id = Convert.ToInt32(parts(0))
+                    Me.Id = System.Convert.ToInt32(parts(0))
                     Me.Name = parts(1)
                     Return
                 End If

@@ -115,7 +115,7 @@ Public Class [Double]
     End Property
     Public Overrides ReadOnly Property FieldTypeLabel As String
         Get
-            Return GetLabel("@designer_double")
+            Return GartaNia.Fundamentals.Label.GetLabel("@designer_double")
         End Get
     End Property
     Public Overrides ReadOnly Property TagName As String
@@ -171,7 +171,7 @@ Public Class [Double]
         End Set
     End Property
     Private Function DoubleNullableToString(value As Double?) As String
-        Return Convert.ToString(value)
+        Return System.Convert.ToString(value)
     End Function
     ''' <summary>
     ''' Empty or unparsable text gives Nothing, so typing invalid text clears the default value.
@@ -367,10 +367,10 @@ Public Class [Double]
             ' Only empty entries are filled from labels, so a label is resolved once and then
             ' kept.
             If String.IsNullOrEmpty(_TypeShowCurrencyCodeArray(0)) Then
-                _TypeShowCurrencyCodeArray(0) = GetLabel("@MF_Prefix")
+                _TypeShowCurrencyCodeArray(0) = GartaNia.Fundamentals.Label.GetLabel("@MF_Prefix")
             End If
             If String.IsNullOrEmpty(_TypeShowCurrencyCodeArray(1)) Then
-                _TypeShowCurrencyCodeArray(1) = GetLabel("@MF_Suffix")
+                _TypeShowCurrencyCodeArray(1) = GartaNia.Fundamentals.Label.GetLabel("@MF_Suffix")
             End If
 
             Return _TypeShowCurrencyCodeArray

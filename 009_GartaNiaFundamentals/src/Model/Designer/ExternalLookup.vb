@@ -14,7 +14,7 @@ Public Class ExternalLookup
     ''' Initialized from a label when the object is created, so a new field starts as "none" in the
     ''' current language.
     ''' </summary>
-    Private _RelationTypeString As String = Label.GetLabel("@custom_none")
+    Private _RelationTypeString As String = GartaNia.Fundamentals.Label.GetLabel("@custom_none")
 
     Public Const EXTERNALLOOKUP_ALLOWADDROWS_PROPERTYNAME As String = "AllowAddRowsString"
     Private _AllowAddRowsString As String = ConvertBooleanToString(False)
@@ -62,7 +62,7 @@ Public Class ExternalLookup
     End Property
     Public Overrides ReadOnly Property FieldTypeLabel As String
         Get
-            Return GetLabel("@General_ExternalLookup")
+            Return GartaNia.Fundamentals.Label.GetLabel("@General_ExternalLookup")
         End Get
     End Property
     Public Overrides ReadOnly Property TagName As String
@@ -132,15 +132,15 @@ Public Class ExternalLookup
     Public Function ConvertRelatedToTypeToString(ByVal value As Integer) As String
         Select Case value
             Case 0
-                Return Label.GetLabel("@custom_none")
+                Return GartaNia.Fundamentals.Label.GetLabel("@custom_none")
             Case 1
-                Return Label.GetLabel("@General_Companies")
+                Return GartaNia.Fundamentals.Label.GetLabel("@General_Companies")
             Case 2
-                Return Label.GetLabel("@AddressBook_Persons")
+                Return GartaNia.Fundamentals.Label.GetLabel("@AddressBook_Persons")
             Case 3
-                Return Label.GetLabel("@License_Users")
+                Return GartaNia.Fundamentals.Label.GetLabel("@License_Users")
             Case Else
-                Return Label.GetLabel("@custom_none")
+                Return GartaNia.Fundamentals.Label.GetLabel("@custom_none")
         End Select
     End Function
 
@@ -149,13 +149,13 @@ Public Class ExternalLookup
     ''' </summary>
     Public Function ConvertStringToRelatedToType(ByVal value As String) As Integer
         Select Case value
-            Case Label.GetLabel("@General_Companies")
+            Case GartaNia.Fundamentals.Label.GetLabel("@General_Companies")
                 Return 1
-            Case Label.GetLabel("@AddressBook_Persons")
+            Case GartaNia.Fundamentals.Label.GetLabel("@AddressBook_Persons")
                 Return 2
-            Case Label.GetLabel("@License_Users")
+            Case GartaNia.Fundamentals.Label.GetLabel("@License_Users")
                 Return 3
-            Case Label.GetLabel("@custom_none")
+            Case GartaNia.Fundamentals.Label.GetLabel("@custom_none")
                 Return 0
         End Select
     End Function

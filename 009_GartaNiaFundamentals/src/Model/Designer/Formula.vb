@@ -13,7 +13,7 @@ Public Class Formula
     End Property
     Public Overrides ReadOnly Property FieldTypeLabel As String
         Get
-            Return GetLabel("@designer_formula")
+            Return GartaNia.Fundamentals.Label.GetLabel("@designer_formula")
         End Get
     End Property
     Public Overrides ReadOnly Property TagName As String

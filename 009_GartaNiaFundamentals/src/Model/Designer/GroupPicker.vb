@@ -96,7 +96,7 @@ Namespace Model.Designer
 
         Public Overrides ReadOnly Property FieldTypeLabel As String
             Get
-                Return Label.GetLabel("@General_GroupPicker")
+                Return GartaNia.Fundamentals.Label.GetLabel("@General_GroupPicker")
             End Get
         End Property
 
@@ -138,7 +138,7 @@ Namespace Model.Designer
         ''' </summary>
         Public ReadOnly Property DefaultValueNotSet As Boolean
             Get
-                If Me.DefaultValue.Count = 1 AndAlso Me.DefaultValue(0).Name = Label.GetLabel("@general_notsetvalue") Then
+                If Me.DefaultValue.Count = 1 AndAlso Me.DefaultValue(0).Name = GartaNia.Fundamentals.Label.GetLabel("@general_notsetvalue") Then
                     Return True
                 End If
                 Return False
@@ -170,7 +170,7 @@ Namespace Model.Designer
             Get
                 If _SearchableGroups.Count = 0 Then
                     _SearchableGroups.Add(New SearchableGroupsValue(GroupPicker.VALUE_ALL))
-                    _SearchableGroupsString = Label.GetLabel("@general_all")
+                    _SearchableGroupsString = GartaNia.Fundamentals.Label.GetLabel("@general_all")
 
                     _SearchableGroupsWithChildren = Nothing
                 End If
@@ -197,10 +197,10 @@ Namespace Model.Designer
                     ' Only the first entry is checked. If it is VALUE_ALL, an empty list is
                     ' returned and no groups are loaded.
                     If SearchableGroups(0).Id = GroupPicker.VALUE_ALL Then
-                        _SearchableGroupsWithChildren = New GartaNiaObjectList(Of Group)
+                        _SearchableGroupsWithChildren = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Users.Group)
                     Else
                         ' The id string keeps a trailing delimiter, e.g. ids 4 and 7 give "4 7 ".
-                        _SearchableGroupsWithChildren = Group.LoadWithChildrenByIdList(Provider, SearchableGroupsValue.ConverContactsFromContactListValueListToIdString(SearchableGroups, VALUE_DELIMITER))
+                        _SearchableGroupsWithChildren = GartaNia.Fundamentals.Model.Users.Group.LoadWithChildrenByIdList(Provider, SearchableGroupsValue.ConverContactsFromContactListValueListToIdString(SearchableGroups, VALUE_DELIMITER))
                     End If
                 End If
 
@@ -224,7 +224,7 @@ Namespace Model.Designer
         End Property
 
         Public Const PROPERTYNAME_COPYDOCUMENTPARTSTOPARENT As String = "CopyDocumentPartsToParent"
-        Public Property CopyDocumentPartsToParent As SettingDropDownItemNew = SettingDropDownItemNew.UseSystemSetting
+        Public Property CopyDocumentPartsToParent As SettingDropDownItemNew = SettingDropDownItemNew.UseSystemSetting Implements Interfaces.IXamlPartsPickers.CopyDocumentPartsToParent
 
 
         Public Const VALUE_DELIMITER As String = " "
@@ -283,26 +283,26 @@ Namespace Model.Designer
 
                 Dim properties() = serializedPropertyString.Split(New String() {PropertyDelimiter}, StringSplitOptions.None)
                 If properties.Count = 2 Then
-                    Me.Id = Convert.ToInt32(properties(0))
+                    Me.Id = System.Convert.ToInt32(properties(0))
                     Me.Name = properties(1)
                 ElseIf properties.Count = 3 Then
                     ' In the three-part form, id 0 is read as the "all" entry and the other parts
                     ' are ignored.
-                    If Convert.ToInt32(properties(0)) = 0 Then
+                    If System.Convert.ToInt32(properties(0)) = 0 Then
                         Me.Id = GroupPicker.VALUE_ALL
                         Me.Name = Label.GetLabel("@general_all")
                     Else
-                        Me.Id = Convert.ToInt32(properties(0))
+                        Me.Id = System.Convert.ToInt32(properties(0))
                         Me.Name = properties(1)
                         Dim isLocalProjectString As String = properties(2)
                         Dim value As Integer = Nothing
                         If Int32.TryParse(isLocalProjectString, value) Then
-                            Me.IsLocalGroup = CType(CType(properties(2), Integer), Group.GroupTypes)
+                            Me.IsLocalGroup = CType(CType(properties(2), Integer), GartaNia.Fundamentals.Model.Users.Group.GroupTypes)
                         Else
                             If CType(properties(2), Boolean) Then
-                                Me.IsLocalGroup = Group.GroupTypes.Local
+                                Me.IsLocalGroup = GartaNia.Fundamentals.Model.Users.Group.GroupTypes.Local
                             Else
-                                Me.IsLocalGroup = Group.GroupTypes.AD
+                                Me.IsLocalGroup = GartaNia.Fundamentals.Model.Users.Group.GroupTypes.AD
                             End If
 
                         End If

@@ -88,7 +88,7 @@ Namespace Model.Designer
             End Set
         End Property
 
-        Private _FixToString As String = Label.GetLabel("@custom_none")
+        Private _FixToString As String = GartaNia.Fundamentals.Label.GetLabel("@custom_none")
 
         ''' <summary>
         ''' The getter derives the text from FixTo each time, so the stored string never affects the
@@ -118,7 +118,7 @@ Namespace Model.Designer
             End Set
         End Property
 
-        Private _DefaultTypeString As String = Label.GetLabel("@custom_none")
+        Private _DefaultTypeString As String = GartaNia.Fundamentals.Label.GetLabel("@custom_none")
 
         Public Property DefaultTypeString As String
             Get
@@ -142,13 +142,13 @@ Namespace Model.Designer
             Select Case value
 
                 Case 1
-                    Return Label.GetLabel("@General_ProjectID")
+                    Return GartaNia.Fundamentals.Label.GetLabel("@General_ProjectID")
                 Case 2
-                    Return Label.GetLabel("@General_Company")
+                    Return GartaNia.Fundamentals.Label.GetLabel("@General_Company")
                 Case 3
-                    Return Label.GetLabel("@General_Person")
+                    Return GartaNia.Fundamentals.Label.GetLabel("@General_Person")
                 Case Else
-                    Return Label.GetLabel("@custom_none")
+                    Return GartaNia.Fundamentals.Label.GetLabel("@custom_none")
             End Select
         End Function
 
@@ -159,13 +159,13 @@ Namespace Model.Designer
         ''' </summary>
         Protected Function ConvertStringToIdentityType(value As String) As Integer
             Select Case value
-                Case Label.GetLabel("@General_ProjectID")
+                Case GartaNia.Fundamentals.Label.GetLabel("@General_ProjectID")
                     Return 1
-                Case Label.GetLabel("@General_Company")
+                Case GartaNia.Fundamentals.Label.GetLabel("@General_Company")
                     Return 2
-                Case Label.GetLabel("@General_Person")
+                Case GartaNia.Fundamentals.Label.GetLabel("@General_Person")
                     Return 3
-                Case Label.GetLabel("@custom_none")
+                Case GartaNia.Fundamentals.Label.GetLabel("@custom_none")
                     Return 0
             End Select
         End Function

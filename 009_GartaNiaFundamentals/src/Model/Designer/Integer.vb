@@ -122,7 +122,7 @@ Namespace Model.Designer
             End Set
         End Property
         Private Function IntegerNullableToString(ByVal value As Integer?) As String
-            Return Convert.ToString(value)
+            Return System.Convert.ToString(value)
         End Function
 
         ''' <summary>

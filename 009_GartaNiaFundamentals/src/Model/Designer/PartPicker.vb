@@ -53,7 +53,7 @@ Namespace Model.Designer
             Get
                 ' This compares the localized name, not the Id, so the result depends on the label
                 ' language active at the time of the call.
-                If DefaultValue.Count = 1 AndAlso DefaultValue(0).Name = Label.GetLabel("@general_notsetvalue") Then
+                If DefaultValue.Count = 1 AndAlso DefaultValue(0).Name = GartaNia.Fundamentals.Label.GetLabel("@general_notsetvalue") Then
                     Return True
                 Else
                     Return False
@@ -71,7 +71,7 @@ Namespace Model.Designer
                 ' directly, which bypasses the property setters.
                 If _ContactsFromContactList.Count = 0 Then
                     _ContactsFromContactList.Add(New ContactsFromContactListValue(-1))
-                    _ContactsFromContactListString = Label.GetLabel("@general_all")
+                    _ContactsFromContactListString = GartaNia.Fundamentals.Label.GetLabel("@general_all")
                     _SearchMethod = GartaNia.Fundamentals.Enums.Designer.Picker.SearchMethod.Search
                 End If
                 Return _ContactsFromContactList
@@ -132,11 +132,11 @@ Namespace Model.Designer
                     ' An Id of 0 is normalized to -1 with the "all" label. For example,
                     ' "5|||Suppliers" gives Id 5 and Name "Suppliers", while "0|||x" gives Id -1.
                     ' A non-numeric first part makes Convert.ToInt32 throw FormatException.
-                    If Convert.ToInt32(stringArray(0)) = 0 Then
+                    If System.Convert.ToInt32(stringArray(0)) = 0 Then
                         Me.Id = -1
                         Me.Name = Label.GetLabel("@general_all")
                     Else
-                        Me.Id = Convert.ToInt32(stringArray(0))
+                        Me.Id = System.Convert.ToInt32(stringArray(0))
                         Me.Name = stringArray(1)
                     End If
                 Else
@@ -226,7 +226,7 @@ Namespace Model.Designer
         End Property
 
         Public Const PROPERTYNAME_FILTER As String = "Filter"
-        Public Property Filter As XamlControl.FilterType = XamlControl.FilterType.All
+        Public Property Filter As GartaNia.Fundamentals.Objects.Designer.Xaml.XamlControl.FilterType = GartaNia.Fundamentals.Objects.Designer.Xaml.XamlControl.FilterType.All
 
         Public Const PROPERTYNAME_FILTERSTRING As String = "FilterString"
         Public Property FilterString As String
@@ -412,7 +412,7 @@ Namespace Model.Designer
 
         Public Overrides ReadOnly Property FieldTypeLabel As String
             Get
-                Return Label.GetLabel("@Partpicker_Partpicker")
+                Return GartaNia.Fundamentals.Label.GetLabel("@Partpicker_Partpicker")
             End Get
         End Property
 
@@ -422,7 +422,7 @@ Namespace Model.Designer
             End Get
         End Property
 
-        Public Property CopyDocumentPartsToParent As SettingDropDownItemNew = SettingDropDownItemNew.UseSystemSetting
+        Public Property CopyDocumentPartsToParent As SettingDropDownItemNew = SettingDropDownItemNew.UseSystemSetting Implements IXamlPartsPickers.CopyDocumentPartsToParent
 
         ''' <summary>
         ''' This always returns True, and the setter discards its value.
@@ -535,24 +535,24 @@ Namespace Model.Designer
 
         Private _FilterArray() As String
 
-        Protected Function ConvertFilterToString(value As XamlControl.FilterType) As String
+        Protected Function ConvertFilterToString(value As GartaNia.Fundamentals.Objects.Designer.Xaml.XamlControl.FilterType) As String
 
             Dim result As String = Nothing
 
             ' Values outside these four cases return Nothing.
             Select Case value
 
-                Case XamlControl.FilterType.All
-                    result = Label.GetLabel("@Partpicker_SearchBoth")
+                Case GartaNia.Fundamentals.Objects.Designer.Xaml.XamlControl.FilterType.All
+                    result = GartaNia.Fundamentals.Label.GetLabel("@Partpicker_SearchBoth")
 
-                Case XamlControl.FilterType.OnlyCompanies
-                    result = Label.GetLabel("@PartpickerDesign_SearchCompanies")
+                Case GartaNia.Fundamentals.Objects.Designer.Xaml.XamlControl.FilterType.OnlyCompanies
+                    result = GartaNia.Fundamentals.Label.GetLabel("@PartpickerDesign_SearchCompanies")
 
-                Case XamlControl.FilterType.OnlyPersons
-                    result = Label.GetLabel("@PartpickerDesigner_SearchPersons")
+                Case GartaNia.Fundamentals.Objects.Designer.Xaml.XamlControl.FilterType.OnlyPersons
+                    result = GartaNia.Fundamentals.Label.GetLabel("@PartpickerDesigner_SearchPersons")
 
-                Case XamlControl.FilterType.RelatedCompanies
-                    result = Label.GetLabel("@PartPicker_SearchRelatedCompanies")
+                Case GartaNia.Fundamentals.Objects.Designer.Xaml.XamlControl.FilterType.RelatedCompanies
+                    result = GartaNia.Fundamentals.Label.GetLabel("@PartPicker_SearchRelatedCompanies")
 
             End Select
 
@@ -561,7 +561,7 @@ Namespace Model.Designer
         End Function
 
 
-        Protected Function ConvertStringToFilter(value As String) As XamlControl.FilterType
+        Protected Function ConvertStringToFilter(value As String) As GartaNia.Fundamentals.Objects.Designer.Xaml.XamlControl.FilterType
 
             Dim result As XamlControl.FilterType
 
@@ -569,17 +569,17 @@ Namespace Model.Designer
             ' matches no case, and the result is the zero value of FilterType.
             Select Case value
 
-                Case Label.GetLabel("@Partpicker_SearchBoth")
-                    result = XamlControl.FilterType.All
+                Case GartaNia.Fundamentals.Label.GetLabel("@Partpicker_SearchBoth")
+                    result = GartaNia.Fundamentals.Objects.Designer.Xaml.XamlControl.FilterType.All
 
-                Case Label.GetLabel("@PartpickerDesign_SearchCompanies")
-                    result = XamlControl.FilterType.OnlyCompanies
+                Case GartaNia.Fundamentals.Label.GetLabel("@PartpickerDesign_SearchCompanies")
+                    result = GartaNia.Fundamentals.Objects.Designer.Xaml.XamlControl.FilterType.OnlyCompanies
 
-                Case Label.GetLabel("@PartpickerDesigner_SearchPersons")
-                    result = XamlControl.FilterType.OnlyPersons
+                Case GartaNia.Fundamentals.Label.GetLabel("@PartpickerDesigner_SearchPersons")
+                    result = GartaNia.Fundamentals.Objects.Designer.Xaml.XamlControl.FilterType.OnlyPersons
 
-                Case Label.GetLabel("@PartPicker_SearchRelatedCompanies")
-                    result = XamlControl.FilterType.RelatedCompanies
+                Case GartaNia.Fundamentals.Label.GetLabel("@PartPicker_SearchRelatedCompanies")
+                    result = GartaNia.Fundamentals.Objects.Designer.Xaml.XamlControl.FilterType.RelatedCompanies
 
             End Select
 
@@ -598,19 +598,19 @@ Namespace Model.Designer
                 End If
 
                 If String.IsNullOrEmpty(_FilterArray(0)) Then
-                    _FilterArray(0) = Label.GetLabel("@Partpicker_SearchBoth")
+                    _FilterArray(0) = GartaNia.Fundamentals.Label.GetLabel("@Partpicker_SearchBoth")
                 End If
 
                 If String.IsNullOrEmpty(_FilterArray(1)) Then
-                    _FilterArray(1) = Label.GetLabel("@PartpickerDesign_SearchCompanies")
+                    _FilterArray(1) = GartaNia.Fundamentals.Label.GetLabel("@PartpickerDesign_SearchCompanies")
                 End If
 
                 If String.IsNullOrEmpty(_FilterArray(2)) Then
-                    _FilterArray(2) = Label.GetLabel("@PartpickerDesigner_SearchPersons")
+                    _FilterArray(2) = GartaNia.Fundamentals.Label.GetLabel("@PartpickerDesigner_SearchPersons")
                 End If
 
                 If String.IsNullOrEmpty(_FilterArray(3)) Then
-                    _FilterArray(3) = Label.GetLabel("@PartPicker_SearchRelatedCompanies")
+                    _FilterArray(3) = GartaNia.Fundamentals.Label.GetLabel("@PartPicker_SearchRelatedCompanies")
                 End If
 
                 Return _FilterArray
@@ -638,13 +638,13 @@ Namespace Model.Designer
             ' Unmatched strings fall through to the zero value of the enum.
             Select Case value
 
-                Case Label.GetLabel("@General_WarnOnInput")
+                Case GartaNia.Fundamentals.Label.GetLabel("@General_WarnOnInput")
                     result = Enums.HandleContactsWithoutAddressType.WarnOnInput
 
-                Case Label.GetLabel("@General_AlwaysAllow")
+                Case GartaNia.Fundamentals.Label.GetLabel("@General_AlwaysAllow")
                     result = Enums.HandleContactsWithoutAddressType.AlwaysAllow
 
-                Case Label.GetLabel("@General_AlwaysDecline")
+                Case GartaNia.Fundamentals.Label.GetLabel("@General_AlwaysDecline")
                     result = Enums.HandleContactsWithoutAddressType.AlwaysDecline
 
             End Select
@@ -663,15 +663,15 @@ Namespace Model.Designer
                 End If
 
                 If String.IsNullOrEmpty(_HowToHandleArray(0)) Then
-                    _HowToHandleArray(0) = Label.GetLabel("@General_WarnOnInput")
+                    _HowToHandleArray(0) = GartaNia.Fundamentals.Label.GetLabel("@General_WarnOnInput")
                 End If
 
                 If String.IsNullOrEmpty(_HowToHandleArray(1)) Then
-                    _HowToHandleArray(1) = Label.GetLabel("@General_AlwaysAllow")
+                    _HowToHandleArray(1) = GartaNia.Fundamentals.Label.GetLabel("@General_AlwaysAllow")
                 End If
 
                 If String.IsNullOrEmpty(_HowToHandleArray(2)) Then
-                    _HowToHandleArray(2) = Label.GetLabel("@General_AlwaysDecline")
+                    _HowToHandleArray(2) = GartaNia.Fundamentals.Label.GetLabel("@General_AlwaysDecline")
                 End If
 
                 Return _HowToHandleArray

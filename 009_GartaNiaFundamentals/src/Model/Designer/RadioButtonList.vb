@@ -62,7 +62,7 @@ Namespace Model.Designer
 
     Public Overrides ReadOnly Property FieldTypeLabel As String
       Get
-        Return Label.GetLabel("@designer_radiobutton")
+        Return GartaNia.Fundamentals.Label.GetLabel("@designer_radiobutton")
 
       End Get
     End Property

@@ -21,7 +21,7 @@ Namespace Model.Designer
 
     Public Overrides ReadOnly Property FieldTypeLabel As String
       Get
-        Return Label.GetLabel("@General_Report")
+        Return GartaNia.Fundamentals.Label.GetLabel("@General_Report")
       End Get
     End Property
 
@@ -52,7 +52,7 @@ Namespace Model.Designer
         If _Report Is Nothing Then
           _Report = LicenseManager.Reporting.Report.Create(Provider)
           _Report.ReportId = -1
-          _Report.ReportName = Label.GetLabel("@custom_none")
+          _Report.ReportName = GartaNia.Fundamentals.Label.GetLabel("@custom_none")
         End If
         Return _Report
       End Get

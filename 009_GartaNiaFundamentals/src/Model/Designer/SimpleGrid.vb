@@ -58,7 +58,7 @@ Namespace Model.Designer
     Public Overrides ReadOnly Property FieldTypeLabel As String
       Get
         ' This label lookup passes the provider, unlike the other field types here.
-        Return Label.GetLabel("@Grid_Grid", Me.Provider)
+        Return GartaNia.Fundamentals.Label.GetLabel("@Grid_Grid", Me.Provider)
       End Get
     End Property
     Public Overrides ReadOnly Property TagName As String

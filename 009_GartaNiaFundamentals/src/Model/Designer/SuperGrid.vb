@@ -80,7 +80,7 @@ Namespace Model.Designer
 
     Public Overrides ReadOnly Property FieldTypeLabel As String
       Get
-        Return Label.GetLabel("@MF_SuperGrid")
+        Return GartaNia.Fundamentals.Label.GetLabel("@MF_SuperGrid")
       End Get
     End Property
     Public Overrides ReadOnly Property TagName As String

@@ -144,9 +144,9 @@ Namespace Model.Designer
 				_AllowPhoneNumberDialing = value
 			End Set
 		End Property
-		Public ReadOnly Property SuperGridModeSupport As GartaNia.Fundamentals.Enums.Designer.SuperGrid.Mode
+		Public ReadOnly Property SuperGridModeSupport As GartaNia.Fundamentals.Enums.Designer.SuperGrid.Mode Implements ISuperGridCellBinding.SuperGridModeSupport
 			Get
-				Return SuperGrid.Mode.Cell
+				Return GartaNia.Fundamentals.Enums.Designer.SuperGrid.Mode.Cell
 			End Get
 		End Property
 		Public Property SuperGridName As String = "" Implements ISuperGridCellBinding.SuperGridName

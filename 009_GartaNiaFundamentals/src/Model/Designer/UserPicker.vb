@@ -366,11 +366,11 @@ Namespace Model.Designer
 				' becomes "all". A non-numeric id makes Convert.ToInt32 throw.
 				Dim valuePair As String() = serializedPropertyString.Split(New String() {PropertyDelimiter}, StringSplitOptions.None)
 				If valuePair.Count() = 2 Then
-					If Convert.ToInt32(valuePair(0)) = 0 Then
+					If System.Convert.ToInt32(valuePair(0)) = 0 Then
 						Me.Id = MembersOfUserGroupListValue.VALUE_ALL
 						Me.Name = GartaNia.Fundamentals.Label.GetLabel("@general_all")
 					Else
-						Me.Id = Convert.ToInt32(valuePair(0))
+						Me.Id = System.Convert.ToInt32(valuePair(0))
 						Me.Name = valuePair(1)
 					End If
 				Else

@@ -250,7 +250,7 @@ Namespace Model.DigitalPost
                 _GuardianMessages = input
             End Set
         End Property
-        Public Property DistributionArchiveLocations As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.GartaNiaFile.File)
+        Public Property DistributionArchiveLocations As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.File)
         Public Property DistributionArchiveLocationId As Integer
             Get
                 ' Exactly one found location wins over any stored id. Otherwise the stored id is

@@ -7,11 +7,11 @@ Public Class SearchQuery
 	''' <summary>
 	''' MIN_DATE and MAX_DATE mean no date bound; ToXml leaves out any field still at its default.
 	''' </summary>
-	Private _StartedDateFrom As Date = MIN_DATE
-	Private _StartedDateTo As Date = MAX_DATE
+	Private _StartedDateFrom As Date = GartaNia.Fundamentals.General.MIN_DATE
+	Private _StartedDateTo As Date = GartaNia.Fundamentals.General.MAX_DATE
 
-	Private _DeliveryDateFrom As Date = MIN_DATE
-	Private _DeliveryDateTo As Date = MAX_DATE
+	Private _DeliveryDateFrom As Date = GartaNia.Fundamentals.General.MIN_DATE
+	Private _DeliveryDateTo As Date = GartaNia.Fundamentals.General.MAX_DATE
 	''' <summary>
 	''' -6 and -2 are the unset markers; ToXml compares against these same literals, so change them
 	''' together.
@@ -38,7 +38,7 @@ Public Class SearchQuery
 		Set(value As Date)
 			' The value is stored only after CorrectDateToDBDate, so the getter may not return
 			' exactly what was set.
-			_StartedDateFrom = CorrectDateToDBDate(value)
+			_StartedDateFrom = GartaNia.Fundamentals.General.CorrectDateToDBDate(value)
 		End Set
 		Get
 			Return _StartedDateFrom
@@ -48,7 +48,7 @@ Public Class SearchQuery
 	Public Property StartedDateTo As Date
 
 		Set(value As Date)
-			_StartedDateTo = CorrectDateToDBDate(value)
+			_StartedDateTo = GartaNia.Fundamentals.General.CorrectDateToDBDate(value)
 		End Set
 		Get
 			Return _StartedDateTo
@@ -58,7 +58,7 @@ Public Class SearchQuery
 	Public Property DeliveryDateFrom As Date
 
 		Set(value As Date)
-			_DeliveryDateFrom = CorrectDateToDBDate(value)
+			_DeliveryDateFrom = GartaNia.Fundamentals.General.CorrectDateToDBDate(value)
 		End Set
 		Get
 			Return _DeliveryDateFrom
@@ -69,7 +69,7 @@ Public Class SearchQuery
 	Public Property DeliveryDateTo As Date
 
 		Set(value As Date)
-			_DeliveryDateTo = CorrectDateToDBDate(value)
+			_DeliveryDateTo = GartaNia.Fundamentals.General.CorrectDateToDBDate(value)
 		End Set
 		Get
 			Return _DeliveryDateTo
@@ -114,13 +114,13 @@ Public Class SearchQuery
 	Public Function IsDefinedAnyFilter() As Boolean
 
 		Try
-			If IsDateNearExtremDate(StartedDateFrom) = False Then
+			If GartaNia.Fundamentals.General.IsDateNearExtremDate(StartedDateFrom) = False Then
 				Return True
-			ElseIf IsDateNearExtremDate(StartedDateTo) = False Then
+			ElseIf GartaNia.Fundamentals.General.IsDateNearExtremDate(StartedDateTo) = False Then
 				Return True
-			ElseIf IsDateNearExtremDate(DeliveryDateFrom) = False Then
+			ElseIf GartaNia.Fundamentals.General.IsDateNearExtremDate(DeliveryDateFrom) = False Then
 				Return True
-			ElseIf IsDateNearExtremDate(DeliveryDateTo) = False Then
+			ElseIf GartaNia.Fundamentals.General.IsDateNearExtremDate(DeliveryDateTo) = False Then
 				Return True
 			ElseIf UserId > 0 Then
 				Return True
@@ -149,11 +149,11 @@ Public Class SearchQuery
 
 		' Only non-default values become attributes, so FromXml keeps the defaults for absent
 		' ones.
-		If StartedDateFrom <> MIN_DATE Then SetAttribute(objectElement, "startedDateFrom", StartedDateFrom)
-		If StartedDateTo <> MAX_DATE Then SetAttribute(objectElement, "startedDateTo", StartedDateTo)
+		If StartedDateFrom <> GartaNia.Fundamentals.General.MIN_DATE Then SetAttribute(objectElement, "startedDateFrom", StartedDateFrom)
+		If StartedDateTo <> GartaNia.Fundamentals.General.MAX_DATE Then SetAttribute(objectElement, "startedDateTo", StartedDateTo)
 
-		If DeliveryDateFrom <> MIN_DATE Then SetAttribute(objectElement, "deliveryDateFrom", DeliveryDateFrom)
-		If DeliveryDateTo <> MAX_DATE Then SetAttribute(objectElement, "deliveryDateTo", DeliveryDateTo)
+		If DeliveryDateFrom <> GartaNia.Fundamentals.General.MIN_DATE Then SetAttribute(objectElement, "deliveryDateFrom", DeliveryDateFrom)
+		If DeliveryDateTo <> GartaNia.Fundamentals.General.MAX_DATE Then SetAttribute(objectElement, "deliveryDateTo", DeliveryDateTo)
 
 		If UserId <> -6 Then SetAttribute(objectElement, "userId", UserId)
 		If SearchUserIdList <> "" Then SetAttribute(objectElement, "searchUserIdList", SearchUserIdList)

@@ -340,7 +340,7 @@ Namespace Model.DocumentsAndFiles
             If currentElement.Attributes("lastReportedDateService") IsNot Nothing Then
                 rolloutHistory.LastReportedDateService = GetDate(currentElement, "lastReportedDateService")
             Else
-                rolloutHistory.LastReportedDateService = MIN_DATE_2DIGIT_YEAR
+                rolloutHistory.LastReportedDateService = GartaNia.Fundamentals.General.MIN_DATE_2DIGIT_YEAR
             End If
 
             ' If the attribute is missing, the field keeps its initial value
@@ -447,19 +447,19 @@ Namespace Model.DocumentsAndFiles
 
                     ' Dates that fail IsDateRealDate are shown as "Null" instead of their
                     ' placeholder value.
-                    If IsDateRealDate(Me.Initiated) Then
+                    If GartaNia.Fundamentals.General.IsDateRealDate(Me.Initiated) Then
                         debugText.AppendLine(String.Format("Initiated: {0}", Me.Initiated.ToLongTimeString()))
                     Else
                         debugText.AppendLine("Initiated: Null")
                     End If
 
-                    If IsDateRealDate(Me.Started) Then
+                    If GartaNia.Fundamentals.General.IsDateRealDate(Me.Started) Then
                         debugText.AppendLine(String.Format("Started: {0}", Me.Started.ToLongTimeString()))
                     Else
                         debugText.AppendLine("Started: Null")
                     End If
 
-                    If IsDateRealDate(Me.Finished) Then
+                    If GartaNia.Fundamentals.General.IsDateRealDate(Me.Finished) Then
                         debugText.AppendLine(String.Format("Finished: {0}", Me.Finished.ToLongTimeString()))
                     Else
                         debugText.AppendLine("Finished: Null")
@@ -474,7 +474,7 @@ Namespace Model.DocumentsAndFiles
                     ' Duration is written in seconds, and only when both Started and Finished are
                     ' real dates. For example, a start at 10:00:00 and a finish at 10:02:30 give
                     ' 150.
-                    If IsDateRealDate(Me.Started) And IsDateRealDate(Me.Finished) Then
+                    If GartaNia.Fundamentals.General.IsDateRealDate(Me.Started) And GartaNia.Fundamentals.General.IsDateRealDate(Me.Finished) Then
                         Dim durationTime As New TimeSpan()
                         durationTime = Me.Finished.Subtract(Me.Started)
                         debugText.AppendLine(String.Format("Duration: {0}", durationTime.TotalSeconds.ToString()))

@@ -1045,7 +1045,7 @@ Namespace Model.Explorers
                             If mfvalue Is Nothing Then Return True
                             If (TypeOf mfvalue Is Date) Then
                                 'Datovy typ
-                                Return Date.Compare(CDate(mfvalue), General.MIN_DATE) = 0
+                                Return Date.Compare(CDate(mfvalue), GartaNia.Fundamentals.General.MIN_DATE) = 0
                             End If
                             If TypeOf mfvalue Is String Then
                                 Return String.IsNullOrEmpty(mfvalue.ToString)

@@ -56,13 +56,13 @@ Namespace Model.HotKeys
             End Set
         End Property
 
-        Private _NodeType As GartaNia.Fundamentals.Enums.NodeType = CType(0, NodeType)
+        Private _NodeType As GartaNia.Fundamentals.Enums.NodeType = CType(0, GartaNia.Fundamentals.Enums.NodeType)
         Public Property NodeType() As GartaNia.Fundamentals.Enums.NodeType
             Get
                 Return _NodeType
             End Get
             Set(ByVal value As GartaNia.Fundamentals.Enums.NodeType)
-                _NodeType = CType(value, NodeType)
+                _NodeType = CType(value, GartaNia.Fundamentals.Enums.NodeType)
             End Set
         End Property
 
@@ -127,9 +127,9 @@ Namespace Model.HotKeys
         Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As System.Xml.XmlElement) As HotKey
             Dim readAction As HotKeyAction = CType(GetInteger(currentElement, "action"), HotKeyAction)
             Dim readKeyData As Keys = CType(GetInteger(currentElement, "keyData"), Keys)
-            Dim readNodeType As NodeType = CType(0, NodeType)
+            Dim readNodeType As GartaNia.Fundamentals.Enums.NodeType = CType(0, GartaNia.Fundamentals.Enums.NodeType)
             Dim readRecordId As Integer = -1
-            If currentElement.Attributes("nodeType") IsNot Nothing Then readNodeType = CType(GetInteger(currentElement, "nodeType"), NodeType)
+            If currentElement.Attributes("nodeType") IsNot Nothing Then readNodeType = CType(GetInteger(currentElement, "nodeType"), GartaNia.Fundamentals.Enums.NodeType)
             If currentElement.Attributes("recordId") IsNot Nothing Then readRecordId = CType(GetInteger(currentElement, "recordId"), Integer)
             Return Create(provider, readAction, readKeyData, readNodeType, readRecordId)
         End Function

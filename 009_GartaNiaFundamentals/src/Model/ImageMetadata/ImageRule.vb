@@ -206,11 +206,11 @@ Namespace Model.ImageMetadata
             ' type added there must also be added here.
             Dim fieldTypes As New List(Of Designer.BaseFieldType)
             With fieldTypes
-                .Add(Designer.BaseFieldType.DateField)
-                .Add(Designer.BaseFieldType.RealNumberField)
-                .Add(Designer.BaseFieldType.IntegerNumberField)
-                .Add(Designer.BaseFieldType.SingleLineTextBoxField)
-                .Add(Designer.BaseFieldType.MultiLineTextBoxField)
+                .Add(GartaNia.Fundamentals.Enums.Designer.BaseFieldType.DateField)
+                .Add(GartaNia.Fundamentals.Enums.Designer.BaseFieldType.RealNumberField)
+                .Add(GartaNia.Fundamentals.Enums.Designer.BaseFieldType.IntegerNumberField)
+                .Add(GartaNia.Fundamentals.Enums.Designer.BaseFieldType.SingleLineTextBoxField)
+                .Add(GartaNia.Fundamentals.Enums.Designer.BaseFieldType.MultiLineTextBoxField)
             End With
             Return fieldTypes.ToArray()
         End Function
@@ -224,15 +224,15 @@ Namespace Model.ImageMetadata
             ' than one type gets the list of the first match.
             If Me.ExifTag IsNot Nothing Then
                 If Me.ExifTag.IsDateType = True Then
-                    Return {Designer.BaseFieldType.DateField, Designer.BaseFieldType.SingleLineTextBoxField, Designer.BaseFieldType.MultiLineTextBoxField}
+                    Return {GartaNia.Fundamentals.Enums.Designer.BaseFieldType.DateField, GartaNia.Fundamentals.Enums.Designer.BaseFieldType.SingleLineTextBoxField, GartaNia.Fundamentals.Enums.Designer.BaseFieldType.MultiLineTextBoxField}
                 ElseIf Me.ExifTag.IsIntegerType = True Then
                     ' Integer values may also go into real-number fields. Every branch offers the
                     ' two text box types.
-                    Return {Designer.BaseFieldType.RealNumberField, Designer.BaseFieldType.IntegerNumberField, Designer.BaseFieldType.SingleLineTextBoxField, Designer.BaseFieldType.MultiLineTextBoxField}
+                    Return {GartaNia.Fundamentals.Enums.Designer.BaseFieldType.RealNumberField, GartaNia.Fundamentals.Enums.Designer.BaseFieldType.IntegerNumberField, GartaNia.Fundamentals.Enums.Designer.BaseFieldType.SingleLineTextBoxField, GartaNia.Fundamentals.Enums.Designer.BaseFieldType.MultiLineTextBoxField}
                 ElseIf Me.ExifTag.IsDoubleType = True Then
-                    Return {Designer.BaseFieldType.RealNumberField, Designer.BaseFieldType.SingleLineTextBoxField, Designer.BaseFieldType.MultiLineTextBoxField}
+                    Return {GartaNia.Fundamentals.Enums.Designer.BaseFieldType.RealNumberField, GartaNia.Fundamentals.Enums.Designer.BaseFieldType.SingleLineTextBoxField, GartaNia.Fundamentals.Enums.Designer.BaseFieldType.MultiLineTextBoxField}
                 Else
-                    Return {Designer.BaseFieldType.SingleLineTextBoxField, Designer.BaseFieldType.MultiLineTextBoxField}
+                    Return {GartaNia.Fundamentals.Enums.Designer.BaseFieldType.SingleLineTextBoxField, GartaNia.Fundamentals.Enums.Designer.BaseFieldType.MultiLineTextBoxField}
                 End If
             Else
                 ' With no ExifTag set, the result is Nothing rather than an empty array, so

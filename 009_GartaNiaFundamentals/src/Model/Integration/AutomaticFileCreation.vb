@@ -823,7 +823,7 @@ Namespace Model.Integration
                 Throw New WrongConfigurationException("@FileCreation_CorruptedConfiguration", ExceptionType.UnknownArchiveStructurePart, part)
             End If
 
-            Dim dateNow As DateTime = DateTime.Today
+            Dim dateNow As System.DateTime = System.DateTime.Today
 
             Dim itemName As String = String.Empty
 

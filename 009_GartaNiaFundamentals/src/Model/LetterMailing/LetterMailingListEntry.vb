@@ -57,7 +57,7 @@ Namespace Model.LetterMailing
     Public Property Sender As Integer
     Public Property Sender_DisplayName As String
 
-    Public Property AddressType As AddressType = AddressType.Unknown
+    Public Property AddressType As Enums.AddressType = Enums.AddressType.Unknown
 
     Public Property Address As Address
     Public Property PrimaryEmail As EmailAddress

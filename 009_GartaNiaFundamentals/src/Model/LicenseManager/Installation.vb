@@ -359,7 +359,7 @@ Namespace Model.LicenseManager
                 Dim encrypted() As Byte = CryptoService.CreateEncryptor.TransformFinalBlock(byteToEncrypt, 0, byteToEncrypt.Length)
                 Dim unicode As New System.Text.UnicodeEncoding
 
-                Return Convert.ToBase64String(encrypted)
+                Return System.Convert.ToBase64String(encrypted)
             Catch ex As Exception
                 Return String.Empty
             End Try
@@ -367,7 +367,7 @@ Namespace Model.LicenseManager
         Public Shared Function DecryptData(ByVal cryptString As String, ByVal key As String) As String
             If String.IsNullOrEmpty(cryptString) = True Then Return String.Empty
             Try
-                Return Installation.DecryptData(Convert.FromBase64String(cryptString), key)
+                Return Installation.DecryptData(System.Convert.FromBase64String(cryptString), key)
             Catch ex As Exception
                 Return String.Empty
             End Try

@@ -149,25 +149,25 @@ Namespace Model.Log
 			End Set
 		End Property
 
-		Private _StartDate As DateTime
+		Private _StartDate As System.DateTime
 		''' <summary>
-		''' Left unset, this is DateTime.MinValue, and that value is serialized as is.
+		''' Left unset, this is System.DateTime.MinValue, and that value is serialized as is.
 		''' </summary>
-		Public Property StartDate() As DateTime
+		Public Property StartDate() As System.DateTime
 			Get
 				Return Me._StartDate
 			End Get
-			Set(ByVal value As DateTime)
+			Set(ByVal value As System.DateTime)
 				Me._StartDate = value
 			End Set
 		End Property
 
-		Private _FinishDate As DateTime
-		Public Property FinishDate() As DateTime
+		Private _FinishDate As System.DateTime
+		Public Property FinishDate() As System.DateTime
 			Get
 				Return Me._FinishDate
 			End Get
-			Set(ByVal value As DateTime)
+			Set(ByVal value As System.DateTime)
 				Me._FinishDate = value
 			End Set
 		End Property

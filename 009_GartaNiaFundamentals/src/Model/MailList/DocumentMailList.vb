@@ -33,7 +33,7 @@ Inherits GartaNiaObject
     Private _OUTreePath As String
     Private _StatusId As Integer
     Private _Status As String
-    Private _Type As DocumentType
+    Private _Type As Enums.DocumentType
     Private _Locked As Boolean
     Private _ParentFileIsLocked As Boolean
     Private _AttachmentsNumber As Integer
@@ -220,7 +220,7 @@ Inherits GartaNiaObject
         Get
             Dim copyToNames As GartaNiaObjectList(Of DocumentMailListPart) = GetCopyToParts
             If copyToNames IsNot Nothing AndAlso copyToNames.Count > 0 Then
-                Dim sb As New Text.StringBuilder
+                Dim sb As New System.Text.StringBuilder
                 If dividerOfNames Is Nothing Then
                     dividerOfNames = ", "
                 End If
@@ -447,11 +447,11 @@ Inherits GartaNiaObject
         End Set
     End Property
 
-    Public Property Type() As DocumentType
+    Public Property Type() As Enums.DocumentType
         Get
             Return _Type
         End Get
-        Set(value As DocumentType)
+        Set(value As Enums.DocumentType)
             _Type = value
         End Set
     End Property

@@ -598,7 +598,7 @@ Namespace Model.Merge
     ''' </summary>
     Public Function GetDebugInfo() As String
       Try
-        Dim sb = New Text.StringBuilder()
+        Dim sb = New System.Text.StringBuilder()
         sb.AppendLine(String.Format("Name: {0}", Me.Name))
         sb.AppendLine(String.Format("Value: {0}", If(Me.Value Is Nothing, String.Empty, Me.Value)))
         sb.AppendLine(String.Format("ValueType: {0}", Me.ValueType.ToString()))

@@ -204,24 +204,24 @@ Namespace Model.Merge
         End If
         If String.IsNullOrEmpty(pattern) Then
           If culture IsNot Nothing Then
-            ret = Common.GartaNiaDate.AddLocalOffsetHours(value, Me.LocalOffsetHoursSummer, Me.LocalOffsetHoursWinter).ToString("d", culture)
+            ret = GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.AddLocalOffsetHours(value, Me.LocalOffsetHoursSummer, Me.LocalOffsetHoursWinter).ToString("d", culture)
           Else
-            ret = Common.GartaNiaDate.AddLocalOffsetHours(value, Me.LocalOffsetHoursSummer, Me.LocalOffsetHoursWinter).ToShortDateString
+            ret = GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.AddLocalOffsetHours(value, Me.LocalOffsetHoursSummer, Me.LocalOffsetHoursWinter).ToShortDateString
           End If
         Else
           ' A pattern the formatter rejects falls back to the short date format, so a bad pattern
           ' never stops the merge.
           Try
             If culture IsNot Nothing Then
-              ret = Common.GartaNiaDate.AddLocalOffsetHours(value, Me.LocalOffsetHoursSummer, Me.LocalOffsetHoursWinter).ToString(pattern, culture)
+              ret = GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.AddLocalOffsetHours(value, Me.LocalOffsetHoursSummer, Me.LocalOffsetHoursWinter).ToString(pattern, culture)
             Else
-              ret = Common.GartaNiaDate.AddLocalOffsetHours(value, Me.LocalOffsetHoursSummer, Me.LocalOffsetHoursWinter).ToString(pattern, Globalization.CultureInfo.CurrentCulture)
+              ret = GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.AddLocalOffsetHours(value, Me.LocalOffsetHoursSummer, Me.LocalOffsetHoursWinter).ToString(pattern, Globalization.CultureInfo.CurrentCulture)
             End If
           Catch
             If culture IsNot Nothing Then
-              ret = Common.GartaNiaDate.AddLocalOffsetHours(value, Me.LocalOffsetHoursSummer, Me.LocalOffsetHoursWinter).ToString("d", culture)
+              ret = GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.AddLocalOffsetHours(value, Me.LocalOffsetHoursSummer, Me.LocalOffsetHoursWinter).ToString("d", culture)
             Else
-              ret = Common.GartaNiaDate.AddLocalOffsetHours(value, Me.LocalOffsetHoursSummer, Me.LocalOffsetHoursWinter).ToShortDateString
+              ret = GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.AddLocalOffsetHours(value, Me.LocalOffsetHoursSummer, Me.LocalOffsetHoursWinter).ToShortDateString
             End If
           End Try
         End If

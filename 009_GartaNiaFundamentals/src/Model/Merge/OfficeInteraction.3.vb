@@ -38,9 +38,9 @@ Namespace Model.Merge
         If (_Document IsNot Nothing) Then
           If Me.Document.HasAttachment Then
             ' Yes and no come from labels looked up through GetLabel, not from fixed text.
-            mergeFieldData.SetValue(GetLabel("@general_yes"), MergeValueType.Normal)
+            mergeFieldData.SetValue(GartaNia.Fundamentals.Label.GetLabel("@general_yes"), MergeValueType.Normal)
           Else
-            mergeFieldData.SetValue(GetLabel("@general_no"), MergeValueType.Normal)
+            mergeFieldData.SetValue(GartaNia.Fundamentals.Label.GetLabel("@general_no"), MergeValueType.Normal)
           End If
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_Number) Then

@@ -138,7 +138,7 @@ Namespace Model.Merge
                 If _AllNumericFields Is Nothing Then
                     _AllNumericFields = New List(Of String)
                     If Me(Provider) IsNot Nothing Then
-                        For Each designerField As Field In Me(Provider)
+                        For Each designerField As GartaNia.Fundamentals.Model.MetaForms.Field In Me(Provider)
                             If designerField.Type = BaseFieldType.Double OrElse designerField.Type = BaseFieldType.Integer Then
                                 _AllNumericFields.Add("[" & designerField.Name & "]")
                             End If
@@ -214,7 +214,7 @@ Namespace Model.Merge
                     _AllFields = MergeFieldData.AllFields(provider, False)
                 End If
                 If _AllFields Is Nothing Then
-                    _AllFields = New GartaNiaObjectList(Of Field)
+                    _AllFields = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field)
                 End If
                 Return _AllFields
             End Get
@@ -229,7 +229,7 @@ Namespace Model.Merge
             Get
                 If _AllFieldsHashtable Is Nothing Then
                     _AllFieldsHashtable = New Hashtable
-                    For Each designerField As Field In Me(provider)
+                    For Each designerField As GartaNia.Fundamentals.Model.MetaForms.Field In Me(provider)
                         ' Keys are lowercased and the first field with a given name wins.
                         If Not _AllFieldsHashtable.ContainsKey(designerField.Name.ToLower) Then
                             _AllFieldsHashtable.Add(designerField.Name.ToLower, designerField)
@@ -522,7 +522,7 @@ Namespace Model.Merge
                     ' That value is matched only against the first entry in Values: a match yields
                     ' its text and any other positive id yields an empty string.
                     If field.FieldId > 0 Then
-                        Dim userField As Field
+                        Dim userField As GartaNia.Fundamentals.Model.MetaForms.Field
                         userField = Field.LoadByFieldId(Provider, field.FieldId)
                         If userField IsNot Nothing Then
                             Dim document As New Xml.XmlDocument
@@ -988,7 +988,7 @@ Namespace Model.Merge
                         ' This substring test is a cheap check before the XML is parsed. Each
                         ' matching field parses the whole document again.
                         If lowerCustomData.Contains("<" & newName.ToLower & ">") Then
-                            Dim field As New Field(Provider)
+                            Dim field As New GartaNia.Fundamentals.Model.MetaForms.Field(Provider)
                             field.Type = BaseFieldType.Double
                             field.Name = newName
                             AddNumericFieldValue(lowerCustomData, field)
@@ -1003,7 +1003,7 @@ Namespace Model.Merge
         Protected Function GetDesignerFieldByName(ByVal fieldName As String) As GartaNia.Fundamentals.Model.MetaForms.Field
             ' The lookup is case-insensitive because the table keys are lowercased.
             If AllFieldsHashtable(Provider).ContainsKey(fieldName.ToLower) Then
-                Return DirectCast(AllFieldsHashtable(Provider)(fieldName.ToLower), Field)
+                Return DirectCast(AllFieldsHashtable(Provider)(fieldName.ToLower), GartaNia.Fundamentals.Model.MetaForms.Field)
             End If
             Return Nothing
         End Function
@@ -1021,7 +1021,7 @@ Namespace Model.Merge
             End If
         End Function
         Public Function IsAddressFromPickerMergeField(ByVal mergeFieldData As MergeFieldData) As Boolean
-            Dim designField As Field = mergeFieldData.FieldByName(mergeFieldData.FieldName)
+            Dim designField As GartaNia.Fundamentals.Model.MetaForms.Field = mergeFieldData.FieldByName(mergeFieldData.FieldName)
             If designField Is Nothing Then
                 Return False
             End If
@@ -1048,7 +1048,7 @@ Namespace Model.Merge
             Return False
         End Function
         Public Function IsMergeFieldWithPattern(ByVal mergeFieldData As MergeFieldData) As Boolean
-            Dim designField As Field = mergeFieldData.FieldByName(mergeFieldData.FieldName)
+            Dim designField As GartaNia.Fundamentals.Model.MetaForms.Field = mergeFieldData.FieldByName(mergeFieldData.FieldName)
             If designField Is Nothing Then
                 Return False
             End If
@@ -1067,7 +1067,7 @@ Namespace Model.Merge
             Return False
         End Function
         Public Function GetMergeFieldPattern(ByVal mergeFieldData As MergeFieldData, objectType As ObjectType) As String
-            Dim designField As Field = mergeFieldData.FieldByName(mergeFieldData.FieldName)
+            Dim designField As GartaNia.Fundamentals.Model.MetaForms.Field = mergeFieldData.FieldByName(mergeFieldData.FieldName)
             If designField Is Nothing Then
                 Return String.Empty
             End If
@@ -1127,8 +1127,8 @@ Namespace Model.Merge
                         If mergeFieldData.FieldType = MicrosoftOfficeProperty.GartaNiaFieldType.BuiltIn Then
                             mergeFieldData.SetValue(fieldExtractor.GetSystemFieldValue(mergeFieldData.BuiltInField), MergeValueType.Unformatted)
                         Else
-                            Dim designerField As Field = Nothing
-                            For Each field As Field In Me(addressContact.Provider)
+                            Dim designerField As GartaNia.Fundamentals.Model.MetaForms.Field = Nothing
+                            For Each field As GartaNia.Fundamentals.Model.MetaForms.Field In Me(addressContact.Provider)
                                 ' This lookup trims and lowercases the stored field name.
                                 ' GetDesignerFieldByName only lowercases it.
                                 If field.Name.Trim.ToLower = mergeFieldData.FieldName.ToLower Then

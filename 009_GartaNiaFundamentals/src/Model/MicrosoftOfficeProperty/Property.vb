@@ -335,7 +335,7 @@ Namespace Model.MicrosoftOfficeProperty
     ''' </summary>
     Public Function GetDebugInfo() As String
       Try
-        Dim sb As New Text.StringBuilder
+        Dim sb As New System.Text.StringBuilder
         sb.AppendLine(String.Format("BuiltInField: {0}", Me.BuiltInField.ToString))
         sb.AppendLine(String.Format("CustomFieldName: {0}", Me.CustomFieldName))
         sb.AppendLine(String.Format("FieldType: {0}", Me.FieldType.ToString))

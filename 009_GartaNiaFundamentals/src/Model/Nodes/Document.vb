@@ -11,7 +11,7 @@ Namespace Model.Nodes
 ''' </summary>
 Public Class Document
 	Inherits NodeBase
-	Implements INodeWithFilePermissions, IObjectWithOffline
+	Implements INodeWithFilePermissions, IObjectWithOffline, IObjectWithPermissions
 
     Property CheckedOutTo As Integer
     Property HasShortcut As Boolean
@@ -29,7 +29,7 @@ Public Class Document
         End Get
     End Property
     Property DocumentTypeId As Integer
-    Property FileId As Integer
+    Property FileId As Integer Implements INodeWithFilePermissions.FileId
     Property MailListId As Integer
     Function IsDocumentMailList() As Boolean
         ' True only for a document with no file that sits directly under a folder.

@@ -31,7 +31,7 @@ Namespace Model.Nodes
         Private _FileID As Integer
 
         '** Needed in SendNow
-        Public Property FileId() As Integer
+        Public Property FileId() As Integer Implements INodeWithFilePermissions.FileId
             Get
                 Return _FileID
             End Get

@@ -167,7 +167,7 @@ Namespace Model.Notification
 
         Private _Parts As GartaNiaObjectList(Of Part.Part)
 
-        Private _ConversationItems As GartaNiaObjectList(Of Conversation)
+        Private _ConversationItems As GartaNiaObjectList(Of ConversationV2.Conversation)
 
         Private _TaskListId As Integer
 
@@ -674,7 +674,7 @@ Namespace Model.Notification
         ''' <summary>
         ''' Always asks Parts to load, so reading it on a saved notification may call the provider.
         ''' </summary>
-        Public Property PartList() As GartaNiaObjectList(Of Part.Part)
+        Public Property PartList() As GartaNiaObjectList(Of Part.Part) Implements IObjectWithParts.PartList
             Set(ByVal value As GartaNiaObjectList(Of Part.Part))
                 Parts(True) = value
             End Set
@@ -684,11 +684,11 @@ Namespace Model.Notification
             End Get
         End Property
 
-        Public Property ConversationItems As GartaNiaObjectList(Of Conversation)
+        Public Property ConversationItems As GartaNiaObjectList(Of ConversationV2.Conversation) Implements IObjectWithConversations.ConversationItems
             Get
                 Return Me._ConversationItems
             End Get
-            Set(ByVal value As GartaNiaObjectList(Of Conversation))
+            Set(ByVal value As GartaNiaObjectList(Of ConversationV2.Conversation))
                 Me._ConversationItems = value
             End Set
         End Property
@@ -836,7 +836,7 @@ Namespace Model.Notification
         ''' ApplicationName and SourceId are not written by ToXml or read by FromXml, so they do not
         ''' survive an XML round trip.
         ''' </summary>
-        Public Property ApplicationName As String
+        Public Property ApplicationName As String Implements IAddigionalLogArgumentsSupport.ApplicationName
             Get
                 Return _ApplicationName
             End Get
@@ -845,7 +845,7 @@ Namespace Model.Notification
             End Set
         End Property
 
-        Public Property SourceId As Integer
+        Public Property SourceId As Integer Implements IAddigionalLogArgumentsSupport.SourceId
             Get
                 Return _SourceId
             End Get
@@ -927,7 +927,7 @@ Namespace Model.Notification
             ' After a successful load ConversationItems is never Nothing, so callers can iterate
             ' it without a check.
             If (Notifi IsNot Nothing) AndAlso (Notifi._ConversationItems Is Nothing) Then
-                Notifi._ConversationItems = New GartaNiaObjectList(Of Conversation)
+                Notifi._ConversationItems = New GartaNiaObjectList(Of ConversationV2.Conversation)
             End If
 
 
@@ -1203,7 +1203,7 @@ Namespace Model.Notification
                 End If
 
                 ' Assigned on every call, whether or not a "conversation" element exists.
-                ._ConversationItems = GartaNiaObjectList(Of Conversation).FromXml(provider.ConversationV2, currentElement, "conversation")
+                ._ConversationItems = GartaNiaObjectList(Of ConversationV2.Conversation).FromXml(provider.ConversationV2, currentElement, "conversation")
 
                 If currentElement.Attributes("referenceFileLocked") IsNot Nothing Then
                     .ReferenceFileLocked = SerializableObject.GetBoolean(currentElement, "referenceFileLocked")
@@ -1241,11 +1241,11 @@ Namespace Model.Notification
 
 #Region " LogObject Implementation "
 
-        Public Function GetPrimaryKey() As Integer Implements ILogObject.GetPrimaryKey
+        Public Function GetPrimaryKey() As Integer Implements IEditableObject.GetPrimaryKey
             Return _NotificationId
         End Function
 
-        Public Function ObjectIsCreated() As Boolean Implements ILogObject.ObjectIsCreated
+        Public Function ObjectIsCreated() As Boolean Implements IEditableObject.ObjectIsCreated
             ' Compares with 0, matching IsNewObject: any non-zero id counts as created.
             Return _NotificationId <> Nothing
         End Function
@@ -1388,7 +1388,7 @@ Namespace Model.Notification
         ''' PartList itself: Clear empties that same instance before AddRange, and the notification
         ''' ends with no parts.
         ''' </summary>
-        Public Sub SaveParts(parts As GartaNiaObjectList(Of Part.Part))
+        Public Sub SaveParts(parts As GartaNiaObjectList(Of Part.Part)) Implements IObjectWithParts.SaveParts
 
             PartList.Clear()
             PartList.AddRange(parts)

@@ -218,7 +218,7 @@ Namespace Model.Notification
         ' The type is loaded once and cached, so changing TaskTypeId afterwards does not replace
         ' an already loaded type.
         If _TaskType Is Nothing Then
-          _TaskType = Notification.TaskType.LoadById(Provider, _TaskTypeId)
+          _TaskType = GartaNia.Fundamentals.Model.Notification.TaskType.LoadById(Provider, _TaskTypeId)
         End If
         Return _TaskType
       End Get

@@ -898,7 +898,7 @@ Namespace Model.Part
                     With CType(resultPart, GroupPart)
                         ' disabled and local are read for groups without a presence check.
                         .Disabled = GetBoolean(childElement, "disabled")
-                        .Local = CType(GetInteger(childElement, "local"), Group.GroupTypes)
+                        .Local = CType(GetInteger(childElement, "local"), GartaNia.Fundamentals.Model.Users.Group.GroupTypes)
                     End With
 
 

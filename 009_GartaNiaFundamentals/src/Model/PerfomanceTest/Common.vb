@@ -121,7 +121,7 @@ Namespace Model.PerfomanceTest
     ''' gives a negative span and also False.
     ''' </summary>
     Public Shared Function IsObsoleteDate(dt As Date) As Boolean
-      If Not General.IsCorrectDBDate(dt) Then Return True
+      If Not GartaNia.Fundamentals.General.IsCorrectDBDate(dt) Then Return True
 
       Dim diff As New TimeSpan
       diff = Date.Now.Subtract(dt)

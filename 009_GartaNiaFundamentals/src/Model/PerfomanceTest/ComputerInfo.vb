@@ -535,7 +535,7 @@ Public Class ComputerInfo
     ''' </summary>
     Public Shared Function CreatedFixDate(ByRef compInfo As ComputerInfo) As DateTime
         If compInfo Is Nothing Then Return DateTime.MinValue
-        If General.IsCorrectDBDate(compInfo.Created) Then Return compInfo.Created
+        If GartaNia.Fundamentals.General.IsCorrectDBDate(compInfo.Created) Then Return compInfo.Created
 
         If compInfo.HistoryGetStatistics Is Nothing OrElse
             compInfo.HistoryGetStatistics.Count = 0 Then
@@ -564,13 +564,13 @@ Public Class ComputerInfo
 
         Dim isClearObsolete As Boolean = False
 
-        If General.IsCorrectDBDate(compInfo.Created) Then
+        If GartaNia.Fundamentals.General.IsCorrectDBDate(compInfo.Created) Then
             isClearObsolete = Common.IsObsoleteDate(compInfo.Created)
         End If
 
         If Not isClearObsolete Then
             Dim computerInfoDate As DateTime = compInfo.LastGetStatisticsDate
-            If General.IsCorrectDBDate(computerInfoDate) Then
+            If GartaNia.Fundamentals.General.IsCorrectDBDate(computerInfoDate) Then
                 isClearObsolete = Common.IsObsoleteDate(computerInfoDate)
             End If
         End If
@@ -708,7 +708,7 @@ Public Class ComputerInfo
             End If
         End If
 
-        If Not General.IsCorrectDBDate(computerInfo.Created) Then
+        If Not GartaNia.Fundamentals.General.IsCorrectDBDate(computerInfo.Created) Then
             errorMsg &= vbCrLf & "Wrong property Created"
             retVal = False
         End If

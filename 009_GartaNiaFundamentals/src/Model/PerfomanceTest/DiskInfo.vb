@@ -130,7 +130,7 @@ Namespace Model.PerfomanceTest
         ''' separators differ by machine.
         ''' </summary>
         Public Function ToDebugString() As String
-            Dim sb As New Text.StringBuilder
+            Dim sb As New System.Text.StringBuilder
             sb.Append(String.Format("    DiskName: {0}", Me.DiskName.PadRight(10)))
             sb.Append(String.Format("    Caption: {0}", Me.Caption.PadRight(10)))
             sb.Append(String.Format("    FileSystem: {0}", Me.FileSystem.PadRight(10)))

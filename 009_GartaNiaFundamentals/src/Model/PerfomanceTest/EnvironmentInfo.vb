@@ -272,7 +272,7 @@ Namespace Model.PerfomanceTest
 
             Dim result As String = String.Empty
 
-            Dim sb As New Text.StringBuilder
+            Dim sb As New System.Text.StringBuilder
 
             Dim writer As New System.IO.StringWriter(sb)
 
@@ -423,13 +423,13 @@ Namespace Model.PerfomanceTest
                     ' Only the newest logon record of the scan is appended to the stored history.
                     ' If several records share the latest DateScan, the first one wins. A scan
                     ' with no records, or only records at MIN_DATE or earlier, adds nothing.
-                    Dim logonDate As Date = General.MIN_DATE
+                    Dim logonDate As Date = GartaNia.Fundamentals.General.MIN_DATE
                     If computerInfo.LoggedUsersStatistics IsNot Nothing AndAlso computerInfo.LoggedUsersStatistics.Count > 0 Then
                         logonDate = computerInfo.LoggedUsersStatistics.Max(Function(lu As LoggedUsers) lu.DateScan)
                     End If
 
                     Dim loggerUsers As LoggedUsers = Nothing
-                    If logonDate > General.MIN_DATE Then
+                    If logonDate > GartaNia.Fundamentals.General.MIN_DATE Then
                         loggerUsers = (From lu In computerInfo.LoggedUsersStatistics Where lu.DateScan = logonDate).ToArray().FirstOrDefault()
                     End If
 
@@ -690,11 +690,11 @@ Namespace Model.PerfomanceTest
                         environmentInfo.SQLServerInfo.SizeAllDocuments = currentSQLServerInfo.SizeAllDocuments
                     End If
 
-                    If General.IsCorrectDBDate(currentSQLServerInfo.SizeAllDocumentsStartDate) Then
+                    If GartaNia.Fundamentals.General.IsCorrectDBDate(currentSQLServerInfo.SizeAllDocumentsStartDate) Then
                         environmentInfo.SQLServerInfo.SizeAllDocumentsStartDate = currentSQLServerInfo.SizeAllDocumentsStartDate
                     End If
 
-                    If Not General.IsDateNearExtremDate(currentSQLServerInfo.SizeAllDocumentsDate) Then
+                    If Not GartaNia.Fundamentals.General.IsDateNearExtremDate(currentSQLServerInfo.SizeAllDocumentsDate) Then
                         environmentInfo.SQLServerInfo.SizeAllDocumentsDate = currentSQLServerInfo.SizeAllDocumentsDate
                     End If
 

@@ -348,7 +348,7 @@ Namespace Model.PerfomanceTest
         ''' MIN_DATE stays in place when FromXml finds no sizeAllDocumentsStartDate attribute, so
         ''' readers should treat it as "not set".
         ''' </summary>
-        Private _SizeAllDocumentsStartDate As Date = General.MIN_DATE
+        Private _SizeAllDocumentsStartDate As Date = GartaNia.Fundamentals.General.MIN_DATE
         Public Property SizeAllDocumentsStartDate() As Date
             Get
                 Return _SizeAllDocumentsStartDate
@@ -358,7 +358,7 @@ Namespace Model.PerfomanceTest
             End Set
         End Property
 
-        Private _SizeAllDocumentsDate As Date = General.MIN_DATE
+        Private _SizeAllDocumentsDate As Date = GartaNia.Fundamentals.General.MIN_DATE
         Public Property SizeAllDocumentsDate() As Date
             Get
                 Return _SizeAllDocumentsDate
@@ -621,7 +621,7 @@ Namespace Model.PerfomanceTest
         ''' the prefix tested below. A null license gives False. StartsWith(String) compares using
         ''' the current culture.
         ''' </summary>
-        Public Shared Function NeedLimitationForSQLExpress(license As License) As Boolean
+        Public Shared Function NeedLimitationForSQLExpress(license As Model.License.License) As Boolean
             ' Only localDB for customers, for Systemmanager it is also SQLExpress
             If (license IsNot Nothing) Then
                 If (license.HasModule(CType(LicenseType.LocalDB_Customer, LicenseType))) Then

@@ -1,6 +1,6 @@
 Namespace Model.Permission
   Partial Public Class OrganizationalUserPermission
-    Inherits OrganizationalUserPermissionBase
+    Inherits OrganizationalPermission
     Implements IShowPermissionOnUI,
                GartaNia.Fundamentals.Model.Permission.IShowUserPermissionOnUI
   End Class

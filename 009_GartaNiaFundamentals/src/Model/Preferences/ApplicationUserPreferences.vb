@@ -101,7 +101,7 @@ Namespace Model.Preferences
       Get
         ' Zero means unset, and the getter then reports 300. A fresh object therefore reads 300,
         ' and PackXml, which goes through the getter, never writes 0.
-        Return Convert.ToInt32(If(_OutlookPanelWidth <> 0, _OutlookPanelWidth, 300))
+        Return System.Convert.ToInt32(If(_OutlookPanelWidth <> 0, _OutlookPanelWidth, 300))
       End Get
       Set(ByVal value As Integer)
         _OutlookPanelWidth = value
@@ -1365,164 +1365,164 @@ Namespace Model.Preferences
       objectElement.AppendChild(node)
       xDocument.AppendChild(objectElement)
 
-      SerializableObject.SetAttribute(node, "colorScheme", Me.ColorScheme)
-      SerializableObject.SetAttribute(node, "ribbonExpanded", Me.RibbonExpanded)
-      SerializableObject.SetAttribute(node, "gartaNiaWidth", Me.GartaNiaWidth)
-      SerializableObject.SetAttribute(node, "gartaNiaHeight", Me.GartaNiaHeight)
-      SerializableObject.SetAttribute(node, "gartaNiaWindowState", CInt(Me.GartaNiaWindowState))
-      SerializableObject.SetAttribute(node, "administrationExplorer_RibbonExpanded", Me.AdministrationExplorer_RibbonExpanded)
-      SerializableObject.SetAttribute(node, "metaFormsExplorer_RibbonExpanded", Me.MetaFormsExplorer_RibbonExpanded)
+      SetAttribute(node, "colorScheme", Me.ColorScheme)
+      SetAttribute(node, "ribbonExpanded", Me.RibbonExpanded)
+      SetAttribute(node, "gartaNiaWidth", Me.GartaNiaWidth)
+      SetAttribute(node, "gartaNiaHeight", Me.GartaNiaHeight)
+      SetAttribute(node, "gartaNiaWindowState", CInt(Me.GartaNiaWindowState))
+      SetAttribute(node, "administrationExplorer_RibbonExpanded", Me.AdministrationExplorer_RibbonExpanded)
+      SetAttribute(node, "metaFormsExplorer_RibbonExpanded", Me.MetaFormsExplorer_RibbonExpanded)
 
-      SerializableObject.SetAttribute(node, "templateExplorer_RibbonExpanded", Me.TemplateExplorer_RibbonExpanded)
+      SetAttribute(node, "templateExplorer_RibbonExpanded", Me.TemplateExplorer_RibbonExpanded)
 
-      SerializableObject.SetAttribute(node, "pathToContractFile", Me.PathToContractFile)
+      SetAttribute(node, "pathToContractFile", Me.PathToContractFile)
       ' A Nothing dictionary writes nothing. UnPackXml still replaces UserSettings with whatever
       ' FromXMLToDictionary returns.
       If Me.UserSettings IsNot Nothing Then
         Value.FromDictionaryToXML(node, Me.UserSettings, "userSettings")
       End If
 
-      SerializableObject.SetAttribute(node, "documentViewId", Me.DocumentViewId)
-      SerializableObject.SetAttribute(node, "lastSelectedExplorerViewId", Me.LastSelectedExplorerViewId)
-      SerializableObject.SetAttribute(node, "fileViewId", Me.FileViewId)
-      SerializableObject.SetAttribute(node, "pcName", Me.PCName)
+      SetAttribute(node, "documentViewId", Me.DocumentViewId)
+      SetAttribute(node, "lastSelectedExplorerViewId", Me.LastSelectedExplorerViewId)
+      SetAttribute(node, "fileViewId", Me.FileViewId)
+      SetAttribute(node, "pcName", Me.PCName)
       ' Written through the getter, so an unset width is stored as 300.
-      SerializableObject.SetAttribute(node, "outlookPanelWidth", Me.OutlookPanelWidth)
-      SerializableObject.SetAttribute(node, "mainNavigationPaneLayoutDefinition", Me.MainNavigationPaneLayoutDefinition)
+      SetAttribute(node, "outlookPanelWidth", Me.OutlookPanelWidth)
+      SetAttribute(node, "mainNavigationPaneLayoutDefinition", Me.MainNavigationPaneLayoutDefinition)
 
-      SerializableObject.SetAttribute(node, "style", CInt(Me.Style))
+      SetAttribute(node, "style", CInt(Me.Style))
       ' Written as "A|R|G|B" through the private StyleColorString property. UnPackXml parses it
       ' back through the same property.
-      SerializableObject.SetAttribute(node, "styleColorString", StyleColorString)
+      SetAttribute(node, "styleColorString", StyleColorString)
       ' Always written, so a new object stores "0,0". That value reads back as 0 by 0, not as the
       ' 1100 by 700 used when the attribute is missing.
-      SerializableObject.SetAttribute(node, "createDocumentFromTemplateSize", String.Format("{0},{1}", Me.CreateDocumentFromTemplate.Width.ToString(), Me.CreateDocumentFromTemplate.Height.ToString()))
+      SetAttribute(node, "createDocumentFromTemplateSize", String.Format("{0},{1}", Me.CreateDocumentFromTemplate.Width.ToString(), Me.CreateDocumentFromTemplate.Height.ToString()))
 
-      SerializableObject.SetAttribute(node, "checkInLastUsersChoice", CInt(Me.CheckInLastUsersChoice))
-      SerializableObject.SetAttribute(node, "uploadNewVersionInLastUsersChoice", CInt(Me.UploadNewVersionInLastUsersChoice))
+      SetAttribute(node, "checkInLastUsersChoice", CInt(Me.CheckInLastUsersChoice))
+      SetAttribute(node, "uploadNewVersionInLastUsersChoice", CInt(Me.UploadNewVersionInLastUsersChoice))
 
-      SerializableObject.SetAttribute(node, "slideShowTimerInterval", Me.SlideShowTimerInterval)
-      SerializableObject.SetAttribute(node, "slideShowType", CInt(Me.SlideShowType))
-      SerializableObject.SetAttribute(node, "playSlideShowInLoop", Me.PlaySlideShowInLoop)
+      SetAttribute(node, "slideShowTimerInterval", Me.SlideShowTimerInterval)
+      SetAttribute(node, "slideShowType", CInt(Me.SlideShowType))
+      SetAttribute(node, "playSlideShowInLoop", Me.PlaySlideShowInLoop)
 
-      SerializableObject.SetAttribute(node, "pictureExplorerDisplayIconType", CInt(Me.PictureExplorerDisplayIconType))
+      SetAttribute(node, "pictureExplorerDisplayIconType", CInt(Me.PictureExplorerDisplayIconType))
 
-      SerializableObject.SetAttribute(node, "searchWindowOpacity", Me.SearchWindowOpacity)
-      SerializableObject.SetAttribute(node, "searchWindowPositionX", Me.SearchWindowPositionX)
-      SerializableObject.SetAttribute(node, "searchWindowPositionY", Me.SearchWindowPositionY)
-      SerializableObject.SetAttribute(node, "addressBookSearchWindowPositionX", Me.AddressBookSearchWindowPositionX)
-      SerializableObject.SetAttribute(node, "addressBookSearchWindowPositionY", Me.AddressBookSearchWindowPositionY)
+      SetAttribute(node, "searchWindowOpacity", Me.SearchWindowOpacity)
+      SetAttribute(node, "searchWindowPositionX", Me.SearchWindowPositionX)
+      SetAttribute(node, "searchWindowPositionY", Me.SearchWindowPositionY)
+      SetAttribute(node, "addressBookSearchWindowPositionX", Me.AddressBookSearchWindowPositionX)
+      SetAttribute(node, "addressBookSearchWindowPositionY", Me.AddressBookSearchWindowPositionY)
 
-      SerializableObject.SetAttribute(node, "picasaDefaultEmail", Me.PicasaDefaultEmail)
+      SetAttribute(node, "picasaDefaultEmail", Me.PicasaDefaultEmail)
 
-      SerializableObject.SetAttribute(node, "designerPropertyWidth", Me.DesignerPropertyWidth)
-      SerializableObject.SetAttribute(node, "designerToolboxWidth", Me.DesignerToolboxWidth)
-      SerializableObject.SetAttribute(node, "designerFormWidth", Me.DesignerFormWidth)
-      SerializableObject.SetAttribute(node, "designerFormHeight", Me.DesignerFormHeight)
-      SerializableObject.SetAttribute(node, "designerWindowState", CInt(Me.DesignerWindowState))
+      SetAttribute(node, "designerPropertyWidth", Me.DesignerPropertyWidth)
+      SetAttribute(node, "designerToolboxWidth", Me.DesignerToolboxWidth)
+      SetAttribute(node, "designerFormWidth", Me.DesignerFormWidth)
+      SetAttribute(node, "designerFormHeight", Me.DesignerFormHeight)
+      SetAttribute(node, "designerWindowState", CInt(Me.DesignerWindowState))
 
-      SerializableObject.SetAttribute(node, "reportManagerFormWidth", Me.ReportManagerFormWidth)
-      SerializableObject.SetAttribute(node, "reportManagerFormHeight", Me.ReportManagerFormHeight)
-      SerializableObject.SetAttribute(node, "reportManagerWindowState", CInt(Me.ReportManagerWindowState))
-      SerializableObject.SetAttribute(node, "reportDataGridColumnsWidths", Me.ReportDataGridColumnsWidths)
+      SetAttribute(node, "reportManagerFormWidth", Me.ReportManagerFormWidth)
+      SetAttribute(node, "reportManagerFormHeight", Me.ReportManagerFormHeight)
+      SetAttribute(node, "reportManagerWindowState", CInt(Me.ReportManagerWindowState))
+      SetAttribute(node, "reportDataGridColumnsWidths", Me.ReportDataGridColumnsWidths)
 
-      SerializableObject.SetAttribute(node, "addinImportEmailDocExplorerSortOrder", Me.AddinImportEmailDocExplorerSortOrder)
+      SetAttribute(node, "addinImportEmailDocExplorerSortOrder", Me.AddinImportEmailDocExplorerSortOrder)
 
       ' The attribute name drops the underscore of the property name. UnPackXml uses the same key.
-      SerializableObject.SetAttribute(node, "officeIntegrationPhrasesTreeExpandedNodesIDs", Me.OfficeIntegration_PhrasesTreeExpandedNodesIDs)
+      SetAttribute(node, "officeIntegrationPhrasesTreeExpandedNodesIDs", Me.OfficeIntegration_PhrasesTreeExpandedNodesIDs)
 
-      SerializableObject.SetAttribute(node, "invoiceTreeSelectedStatus", Me.InvoiceTreeSelectedStatus)
+      SetAttribute(node, "invoiceTreeSelectedStatus", Me.InvoiceTreeSelectedStatus)
 
-      SerializableObject.SetAttribute(node, "documentRegistrationDocumentType", Me.DocumentRegistrationDocumentType)
+      SetAttribute(node, "documentRegistrationDocumentType", Me.DocumentRegistrationDocumentType)
 
-      SerializableObject.SetAttribute(node, "invoiceRecognitionFormState", CInt(Me.InvoiceRecognitionFormState))
-      SerializableObject.SetAttribute(node, "invoiceRecognitionFormRibbonExpanded", Me.InvoiceRecognitionFormRibbonExpanded)
-      SerializableObject.SetAttribute(node, "invoiceRecognitionFormWidth", Me.InvoiceRecognitionFormWidth)
-      SerializableObject.SetAttribute(node, "invoiceRecognitionFormHeight", Me.InvoiceRecognitionFormHeight)
+      SetAttribute(node, "invoiceRecognitionFormState", CInt(Me.InvoiceRecognitionFormState))
+      SetAttribute(node, "invoiceRecognitionFormRibbonExpanded", Me.InvoiceRecognitionFormRibbonExpanded)
+      SetAttribute(node, "invoiceRecognitionFormWidth", Me.InvoiceRecognitionFormWidth)
+      SetAttribute(node, "invoiceRecognitionFormHeight", Me.InvoiceRecognitionFormHeight)
 
-      SerializableObject.SetAttribute(node, "searchSelectedTab", CInt(Me.SearchSelectedTab))
-      SerializableObject.SetAttribute(node, "emailGroup", CInt(Me.EmailGroup))
+      SetAttribute(node, "searchSelectedTab", CInt(Me.SearchSelectedTab))
+      SetAttribute(node, "emailGroup", CInt(Me.EmailGroup))
 
-      SerializableObject.SetAttribute(node, "administrationExplorerWidth", Me.AdministrationExplorerWidth)
-      SerializableObject.SetAttribute(node, "administrationExplorerHeight", Me.AdministrationExplorerHeight)
-      SerializableObject.SetAttribute(node, "administrationExplorerWindowState", CInt(Me.AdministrationExplorerWindowState))
+      SetAttribute(node, "administrationExplorerWidth", Me.AdministrationExplorerWidth)
+      SetAttribute(node, "administrationExplorerHeight", Me.AdministrationExplorerHeight)
+      SetAttribute(node, "administrationExplorerWindowState", CInt(Me.AdministrationExplorerWindowState))
 
-      SerializableObject.SetAttribute(node, "doNotShowCheckOutWarning", Me.DoNotShowCheckOutWarning)
-      SerializableObject.SetAttribute(node, "doNotShowOneNoteSyncronizationWarning", Me.DoNotShowOneNoteSyncronizationWarning)
+      SetAttribute(node, "doNotShowCheckOutWarning", Me.DoNotShowCheckOutWarning)
+      SetAttribute(node, "doNotShowOneNoteSyncronizationWarning", Me.DoNotShowOneNoteSyncronizationWarning)
 
-      SerializableObject.SetAttribute(node, "dailyMailSplitterPosition", Me.DailyMailSplitterPosition)
-      SerializableObject.SetAttribute(node, "dailyMailSplitterExpanded", Me.DailyMailSplitterExpanded)
+      SetAttribute(node, "dailyMailSplitterPosition", Me.DailyMailSplitterPosition)
+      SetAttribute(node, "dailyMailSplitterExpanded", Me.DailyMailSplitterExpanded)
 
-      SerializableObject.SetAttribute(node, "webClientMediaFolderViewMode", Me.WebClientMediaFolderViewMode)
-      SerializableObject.SetAttribute(node, "webClientExplorerIconsSizeValue", Me.WebClientExplorerIconsSizeValue)
-      SerializableObject.SetAttribute(node, "currentPreviewStyle", CInt(Me.CurrentPreviewStyle))
-      SerializableObject.SetAttribute(node, "currentDocumentPreviewStyle", CInt(Me.CurrentDocumentPreviewStyle))
-      SerializableObject.SetAttribute(node, "fronPageViewEnabled", Me.FronPageViewEnabled)
-      SerializableObject.SetAttribute(node, "vPreviewOffset", Me.VPreviewOffset)
-      SerializableObject.SetAttribute(node, "hPreviewOffset", Me.HPreviewOffset)
-      SerializableObject.SetAttribute(node, "agendaMeetingVPreviewOffset", Me.AgendaMeetingVPreviewOffset)
-      SerializableObject.SetAttribute(node, "agendaMeetingHPreviewOffset", Me.AgendaMeetingHPreviewOffset)
-      SerializableObject.SetAttribute(node, "previewFormState", CInt(Me.PreviewFormState))
-      SerializableObject.SetAttribute(node, "previewFormWidth", Me.PreviewFormWidth)
-      SerializableObject.SetAttribute(node, "previewFormHeight", Me.PreviewFormHeight)
-      SerializableObject.SetAttribute(node, "previewFormX", Me.PreviewFormX)
-      SerializableObject.SetAttribute(node, "previewFormY", Me.PreviewFormY)
-      SerializableObject.SetAttribute(node, "previewFormSecondScreen", Me.PreviewFormSecondScreen)
-      SerializableObject.SetAttribute(node, "SPREADSHEETCOMPAREPath", Me.SPREADSHEETCOMPAREPath)
+      SetAttribute(node, "webClientMediaFolderViewMode", Me.WebClientMediaFolderViewMode)
+      SetAttribute(node, "webClientExplorerIconsSizeValue", Me.WebClientExplorerIconsSizeValue)
+      SetAttribute(node, "currentPreviewStyle", CInt(Me.CurrentPreviewStyle))
+      SetAttribute(node, "currentDocumentPreviewStyle", CInt(Me.CurrentDocumentPreviewStyle))
+      SetAttribute(node, "fronPageViewEnabled", Me.FronPageViewEnabled)
+      SetAttribute(node, "vPreviewOffset", Me.VPreviewOffset)
+      SetAttribute(node, "hPreviewOffset", Me.HPreviewOffset)
+      SetAttribute(node, "agendaMeetingVPreviewOffset", Me.AgendaMeetingVPreviewOffset)
+      SetAttribute(node, "agendaMeetingHPreviewOffset", Me.AgendaMeetingHPreviewOffset)
+      SetAttribute(node, "previewFormState", CInt(Me.PreviewFormState))
+      SetAttribute(node, "previewFormWidth", Me.PreviewFormWidth)
+      SetAttribute(node, "previewFormHeight", Me.PreviewFormHeight)
+      SetAttribute(node, "previewFormX", Me.PreviewFormX)
+      SetAttribute(node, "previewFormY", Me.PreviewFormY)
+      SetAttribute(node, "previewFormSecondScreen", Me.PreviewFormSecondScreen)
+      SetAttribute(node, "SPREADSHEETCOMPAREPath", Me.SPREADSHEETCOMPAREPath)
 
-      SerializableObject.SetAttribute(node, "selectContactFromSortColumnIndex", Me.SelectContactFromSortColumnIndex)
+      SetAttribute(node, "selectContactFromSortColumnIndex", Me.SelectContactFromSortColumnIndex)
 
-      SerializableObject.SetAttribute(node, "selectContactFromSortDirection", Me.SelectContactFromSortDirection)
+      SetAttribute(node, "selectContactFromSortDirection", Me.SelectContactFromSortDirection)
 
-      SerializableObject.SetAttribute(node, "activeDocumentFrontPageView", CInt(Me.ActiveDocumentFrontPageView))
-      SerializableObject.SetAttribute(node, "activeDocumentFrontPageFormat", Me.ActiveDocumentFrontPageFormat)
+      SetAttribute(node, "activeDocumentFrontPageView", CInt(Me.ActiveDocumentFrontPageView))
+      SetAttribute(node, "activeDocumentFrontPageFormat", Me.ActiveDocumentFrontPageFormat)
 
-      SerializableObject.SetAttribute(node, "activeFileFrontPageView", CInt(Me.ActiveFileFrontPageView))
+      SetAttribute(node, "activeFileFrontPageView", CInt(Me.ActiveFileFrontPageView))
 
       ' Empty lists are not written at all. Because the getter creates the list on demand, the
       ' IsNot Nothing test always passes here.
       If Me.ComposePdfFormStates IsNot Nothing AndAlso Me.ComposePdfFormStates.Count > 0 Then
         Dim formStatesString = Me.ComposePdfFormStates.ToXmlString
-        SerializableObject.SetAttribute(node, "composePdfFormStatesString", formStatesString)
+        SetAttribute(node, "composePdfFormStatesString", formStatesString)
       End If
 
       If Me.SigningTabEditorStates IsNot Nothing AndAlso Me.SigningTabEditorStates.Count > 0 Then
         Dim formStatesString = Me.SigningTabEditorStates.ToXmlString
-        SerializableObject.SetAttribute(node, "signingTabEditorStatesString", formStatesString)
+        SetAttribute(node, "signingTabEditorStatesString", formStatesString)
       End If
 
       If Me.PropertyManagerFormStates IsNot Nothing AndAlso Me.PropertyManagerFormStates.Count > 0 Then
         Dim formStatesString = Me.PropertyManagerFormStates.ToXmlString
-        SerializableObject.SetAttribute(node, "propertyManagerFormStatesString", formStatesString)
+        SetAttribute(node, "propertyManagerFormStatesString", formStatesString)
       End If
 
       If Me.CombineDocumentsFormStates IsNot Nothing AndAlso Me.CombineDocumentsFormStates.Count > 0 Then
         Dim formStatesString = Me.CombineDocumentsFormStates.ToXmlString
-        SerializableObject.SetAttribute(node, "combineDocumentsFormStatesString", formStatesString)
+        SetAttribute(node, "combineDocumentsFormStatesString", formStatesString)
       End If
       If Me.ComposePDFCropFormStates IsNot Nothing AndAlso Me.ComposePDFCropFormStates.Count > 0 Then
         Dim formStatesString = Me.ComposePDFCropFormStates.ToXmlString
-        SerializableObject.SetAttribute(node, "composePDFCropFormStatesString", formStatesString)
+        SetAttribute(node, "composePDFCropFormStatesString", formStatesString)
       End If
 
       If Me.CombineDocumentsMaslAndStampFormStates IsNot Nothing AndAlso Me.CombineDocumentsMaslAndStampFormStates.Count > 0 Then
         Dim formStatesString = Me.CombineDocumentsMaslAndStampFormStates.ToXmlString
         ' The key spells MaskAndStamp while the property spells MaslAndStamp. UnPackXml reads the
         ' same key, so both must stay as they are for stored data to load.
-        SerializableObject.SetAttribute(node, "combineDocumentsMaskAndStampFormStatesString", formStatesString)
+        SetAttribute(node, "combineDocumentsMaskAndStampFormStatesString", formStatesString)
       End If
 
 
-      SerializableObject.SetAttribute(node, "quickSearchSelectedItem", CInt(Me.QuickSearchSelectedItem))
-      SerializableObject.SetAttribute(node, "quickSearchSelectedParameter", CInt(Me.QuickSearchSelectedParameter))
+      SetAttribute(node, "quickSearchSelectedItem", CInt(Me.QuickSearchSelectedItem))
+      SetAttribute(node, "quickSearchSelectedParameter", CInt(Me.QuickSearchSelectedParameter))
 
-      SerializableObject.SetAttribute(node, "abUserTypeFilterValue", CInt(Me.ABUserTypeFilterValue))
-      SerializableObject.SetAttribute(node, "abUserStatusValue", CInt(Me.ABUserStatusValue))
+      SetAttribute(node, "abUserTypeFilterValue", CInt(Me.ABUserTypeFilterValue))
+      SetAttribute(node, "abUserStatusValue", CInt(Me.ABUserStatusValue))
 
-      SerializableObject.SetAttribute(node, "shareAfterPublishingToOneDrive", Me.ShareAfterPublishingToOneDrive)
-      SerializableObject.SetAttribute(node, "applyPropertiesRule", Me.ApplyPropertiesRule)
+      SetAttribute(node, "shareAfterPublishingToOneDrive", Me.ShareAfterPublishingToOneDrive)
+      SetAttribute(node, "applyPropertiesRule", Me.ApplyPropertiesRule)
 
-      SerializableObject.SetAttribute(node, "webDontShowWarningDownloadDialog", Me.WebDontShowWarningDownloadDialog)
+      SetAttribute(node, "webDontShowWarningDownloadDialog", Me.WebDontShowWarningDownloadDialog)
 
       Me.Xml = xDocument.OuterXml
     End Sub
@@ -1602,7 +1602,7 @@ Namespace Model.Preferences
             ' handler logs and rethrows both.
             Dim size = GetString(node, "createDocumentFromTemplateSize").Split(",".ToCharArray)
 
-            Me.CreateDocumentFromTemplate = New Size(Convert.ToInt32(size(0)), Convert.ToInt32(size(1)))
+            Me.CreateDocumentFromTemplate = New Size(System.Convert.ToInt32(size(0)), System.Convert.ToInt32(size(1)))
           Else
             ' A missing attribute gives 1100 by 700, while a new object that was never unpacked
             ' keeps 0 by 0.
@@ -2098,7 +2098,7 @@ Namespace Model.Preferences
       If Me.UserSettings Is Nothing Then
         Return String.Empty
       Else
-        Dim sb As New Text.StringBuilder
+        Dim sb As New System.Text.StringBuilder
 
         sb.AppendLine(String.Format("Count of UserSettings: {0}", Me.UserSettings.Count))
 

@@ -24,10 +24,10 @@ Namespace Model.Preferences
 			SearchUserId = 0
 			SearchUserIdList = String.Empty
 			ShipmentStatusId = 0
-			StartedDateFrom = General.MIN_DATE
-			StartedDateTo = General.MAX_DATE
-			DeliveryDateFrom = General.MIN_DATE
-			DeliveryDateTo = General.MAX_DATE
+			StartedDateFrom = GartaNia.Fundamentals.General.MIN_DATE
+			StartedDateTo = GartaNia.Fundamentals.General.MAX_DATE
+			DeliveryDateFrom = GartaNia.Fundamentals.General.MIN_DATE
+			DeliveryDateTo = GartaNia.Fundamentals.General.MAX_DATE
 		End Sub
 
 #Region " Properties "
@@ -67,7 +67,7 @@ Namespace Model.Preferences
 		''' <summary>
 		''' Defaults span MIN_DATE to MAX_DATE, so a new instance filters nothing by date.
 		''' </summary>
-		Private _StartedDateFrom As Date = General.MIN_DATE
+		Private _StartedDateFrom As Date = GartaNia.Fundamentals.General.MIN_DATE
 		Public Property StartedDateFrom As Date
 			Get
 				Return _StartedDateFrom
@@ -77,7 +77,7 @@ Namespace Model.Preferences
 			End Set
 		End Property
 
-		Private _StartedDateTo As Date = General.MAX_DATE
+		Private _StartedDateTo As Date = GartaNia.Fundamentals.General.MAX_DATE
 		Public Property StartedDateTo As Date
 			Get
 				Return _StartedDateTo
@@ -104,7 +104,7 @@ Namespace Model.Preferences
 
 #Region " DeliveryDateFrom or Constants "
 
-		Private _DeliveryDateFrom As Date = General.MIN_DATE
+		Private _DeliveryDateFrom As Date = GartaNia.Fundamentals.General.MIN_DATE
 		Public Property DeliveryDateFrom As Date
 			Get
 				Return _DeliveryDateFrom
@@ -114,7 +114,7 @@ Namespace Model.Preferences
 			End Set
 		End Property
 
-		Private _DeliveryDateTo As Date = General.MAX_DATE
+		Private _DeliveryDateTo As Date = GartaNia.Fundamentals.General.MAX_DATE
 		Public Property DeliveryDateTo As Date
 			Get
 				Return _DeliveryDateTo

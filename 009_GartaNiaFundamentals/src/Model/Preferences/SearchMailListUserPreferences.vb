@@ -14,8 +14,8 @@ Namespace Model.Preferences
 #Region " Members "
 
         Private _MailListTypeId As Integer = -1
-        Private _DateFrom As DateTime = MIN_DATE
-        Private _DateTo As DateTime = MAX_DATE
+        Private _DateFrom As DateTime = GartaNia.Fundamentals.General.MIN_DATE
+        Private _DateTo As DateTime = GartaNia.Fundamentals.General.MAX_DATE
         Private _CustomTimePeriod As CustomTimePeriod
 
 #End Region ' Members
@@ -35,8 +35,8 @@ Namespace Model.Preferences
         ''' </summary>
         Public Sub Clear()
             MailListTypeId = -1
-            DateFrom = MIN_DATE
-            DateTo = MAX_DATE
+            DateFrom = GartaNia.Fundamentals.General.MIN_DATE
+            DateTo = GartaNia.Fundamentals.General.MAX_DATE
         End Sub
 
 #End Region 'Methods

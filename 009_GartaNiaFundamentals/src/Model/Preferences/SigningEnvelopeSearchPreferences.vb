@@ -16,12 +16,12 @@ Namespace Model.Preferences
         Private _SearchUserId As Integer = Nothing
         Private _SearchUserIdList As String
         Private _EnvelopeStatusId As Integer = Nothing
-        Private _StartedDateFrom As Date = MIN_DATE
-        Private _StartedDateTo As Date = MAX_DATE
+        Private _StartedDateFrom As Date = GartaNia.Fundamentals.General.MIN_DATE
+        Private _StartedDateTo As Date = GartaNia.Fundamentals.General.MAX_DATE
         Private _StartedCustomTimePeriod As CustomTimePeriod
 
-        Private _DeadlineDateFrom As Date = MIN_DATE
-        Private _DeadlineDateTo As Date = MAX_DATE
+        Private _DeadlineDateFrom As Date = GartaNia.Fundamentals.General.MIN_DATE
+        Private _DeadlineDateTo As Date = GartaNia.Fundamentals.General.MAX_DATE
         Private _DeadlineCustomTimePeriod As CustomTimePeriod
 
         Friend Sub New(ByVal provider As Provider)
@@ -36,10 +36,10 @@ Namespace Model.Preferences
             SearchUserId = Nothing
             SearchUserIdList = String.Empty
             EnvelopeStatusId = Nothing
-            StartedDateFrom = MIN_DATE
-            StartedDateTo = MAX_DATE
-            DeadlineDateFrom = MIN_DATE
-            DeadlineDateTo = MAX_DATE
+            StartedDateFrom = GartaNia.Fundamentals.General.MIN_DATE
+            StartedDateTo = GartaNia.Fundamentals.General.MAX_DATE
+            DeadlineDateFrom = GartaNia.Fundamentals.General.MIN_DATE
+            DeadlineDateTo = GartaNia.Fundamentals.General.MAX_DATE
         End Sub
 
         Public Property SearchUserId As Integer
@@ -357,7 +357,7 @@ Namespace Model.Preferences
         ''' returned.
         ''' </summary>
         Public Shared Function DebugGetString(ByVal preferences As SigningEnvelopeSearchPreferences, ByVal level As Integer) As String
-            Dim msg As New Text.StringBuilder
+            Dim msg As New System.Text.StringBuilder
             Try
                 Dim ind As String = New String(CChar(" "), level * 4)
 

@@ -103,7 +103,7 @@ Namespace Model.Providers
         ''' This is the only one-argument CheckIn overload, so passing a CheckInParameters object
         ''' always selects it.
         ''' </summary>
-        Public MustOverride Function CheckIn(ByVal checkInParameters As CheckInParameters) As Integer
+        Public MustOverride Function CheckIn(ByVal checkInParameters As Model.DocumentProcess.CheckInParameters) As Integer
 
         Public MustOverride Sub UndoCheckOutOfAnotherUser(ByVal documentId As Integer)
         ''' <summary>

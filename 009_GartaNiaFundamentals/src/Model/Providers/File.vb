@@ -241,7 +241,7 @@ Namespace Model.Providers
         ''' <summary>
         ''' includeEmptyFolders defaults to False.
         ''' </summary>
-        Public MustOverride Function GetPathToZIP(nodeID As Integer, nodeType As Enums.NodeType, Optional includeEmptyFolders As Boolean = False) As GeneralZIP.ZipNode
+        Public MustOverride Function GetPathToZIP(nodeID As Integer, nodeType As Enums.NodeType, Optional includeEmptyFolders As Boolean = False) As Model.GeneralZIP.ZipNode
 
 
         Public MustOverride Function LoadFileByNumberNoPermission(number As String) As Model.File

@@ -94,7 +94,7 @@ Namespace Model.RuntimeMFRule
         ''' Appends one entry per rule action to metaFieldValuesList, in list order, creating the
         ''' list when it is Nothing. It always returns True; failures arrive as exceptions.
         ''' </summary>
-        Public Function SetMetaFormFields(setMetaFormFieldList As Workflow.ActivitiesV1.DesigneClasses.SetMetaFormFieldList, rule As RuntimeMFRule, ByRef metaFieldValuesList As List(Of SomeTempClasses.MetaFieldValues)) As Boolean
+        Public Function SetMetaFormFields(setMetaFormFieldList As GartaNia.Workflow.ActivitiesV1.DesigneClasses.SetMetaFormFieldList, rule As RuntimeMFRule, ByRef metaFieldValuesList As List(Of SomeTempClasses.MetaFieldValues)) As Boolean
             Try
                 If metaFieldValuesList Is Nothing Then
                     metaFieldValuesList = New List(Of SomeTempClasses.MetaFieldValues)
@@ -148,7 +148,7 @@ Namespace Model.RuntimeMFRule
             metaFieldValues.Mandatory = mandatory
         End Sub
 
-        Private Function SetMetaField(setMetaFormField As Workflow.ActivitiesV1.DesigneClasses.SetMetaFormField) As SomeTempClasses.MetaFieldValues
+        Private Function SetMetaField(setMetaFormField As GartaNia.Workflow.ActivitiesV1.DesigneClasses.SetMetaFormField) As SomeTempClasses.MetaFieldValues
             Dim metaFieldValues As SomeTempClasses.MetaFieldValues = Nothing
             Dim action As SharedControls.ComboItem = Nothing
             ' If either combo fails to parse, Nothing is returned and SetMetaFormFields still adds

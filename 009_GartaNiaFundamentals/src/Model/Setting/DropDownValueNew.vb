@@ -43,7 +43,7 @@ Public Class DropDownValueNew
     ''' Nothing when no usable number is stored. It never returns the per-setting default from
     ''' GetDefaultItemForDropDownListItem.
     ''' </summary>
-    Default Public Shadows Property Value(Optional typeSetting As TypeSetting = TypeSetting.UserSetting) As SettingDropDownItemNew
+    Default Public Shadows Property Value(typeSetting As TypeSetting) As SettingDropDownItemNew
         Get
             Dim valString As String
             ' Only a UserSetting request looks at the user text. If that text is null or empty,

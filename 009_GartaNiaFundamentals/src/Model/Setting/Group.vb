@@ -27,7 +27,7 @@ Namespace Model.Setting
       End If
 
       ' A duplicate throws. The message shows the setting's cpg as an integer.
-      If _Settings.Contains(aSetting) Then Throw New Exception($"Error with adding setting {Convert.ToString(CInt(aSetting.cpg))}. That setting already exists in collection Settings!")
+      If _Settings.Contains(aSetting) Then Throw New Exception($"Error with adding setting {System.Convert.ToString(CInt(aSetting.cpg))}. That setting already exists in collection Settings!")
 
       _Settings.Add(aSetting)
     End Sub

@@ -164,7 +164,7 @@ Partial Public Class Values
                 Case SettingValueType.DateValue
                     ' Converted with the current culture and taken at call time, so the text
                     ' differs between cultures and between calls.
-                    result = Convert.ToString(DateTime.Now)
+                    result = System.Convert.ToString(DateTime.Now)
                 Case SettingValueType.IntegerValue,
                  SettingValueType.DoubleValue
                     ' Integers and doubles share the text "0", which parses as zero for either
@@ -178,7 +178,7 @@ Partial Public Class Values
                     ' rather than Nothing.
                     result = String.Empty
                 Case SettingValueType.DropDownValueNew
-                    result = Convert.ToString(-1)
+                    result = System.Convert.ToString(-1)
                 Case SettingValueType.BooleanValue
                     ' Yes/no settings are stored as numeric text, with "0" as the default.
                     result = "0"

@@ -302,17 +302,17 @@ Partial Public Class Values
             debugValueOfSetting = DirectCast(.Value, DropDownValueNew)
             ' Both branches read the UserSetting item of the same three settings. In this branch,
             ' DirectCast throws InvalidCastException when a value is not a DropDownValueNew.
-            contactSettingCopy = debugValueOfSetting.Item(TypeSetting.UserSetting)
+            contactSettingCopy = debugValueOfSetting(TypeSetting.UserSetting)
         End With
 
         With Settings.AllSettings(SETTINGID_COPY_PARTS_TO_PARENT_User)
             debugValueOfSetting = DirectCast(.Value, DropDownValueNew)
-            userSettingCopy = debugValueOfSetting.Item(TypeSetting.UserSetting)
+            userSettingCopy = debugValueOfSetting(TypeSetting.UserSetting)
         End With
 
         With Settings.AllSettings(SETTINGID_COPY_PARTS_TO_PARENT_UserGroup)
             debugValueOfSetting = DirectCast(.Value, DropDownValueNew)
-            userGroupSettingCopy = debugValueOfSetting.Item(TypeSetting.UserSetting)
+            userGroupSettingCopy = debugValueOfSetting(TypeSetting.UserSetting)
         End With
 #Else
         contactSettingCopy = CType(Settings.AllSettings(SETTINGID_COPY_PARTS_TO_PARENT).Value, DropDownValueNew).Item(TypeSetting.UserSetting)
@@ -334,7 +334,7 @@ Partial Public Class Values
 #If DEBUG Then
                 With Settings.AllSettings(SETTINGID_COPY_PARTS_TO_PARENT)
                     debugValueOfSetting = DirectCast(.Value, DropDownValueNew)
-                    result = debugValueOfSetting.Item(TypeSetting.UserSetting)
+                    result = debugValueOfSetting(TypeSetting.UserSetting)
                 End With
 #Else
                 result = CType(Settings.AllSettings(SETTINGID_COPY_PARTS_TO_PARENT).Value, DropDownValueNew).Item(TypeSetting.UserSetting)
@@ -344,7 +344,7 @@ Partial Public Class Values
 #If DEBUG Then
                 With Settings.AllSettings(SETTINGID_COPY_PARTS_TO_PARENT_User)
                     debugValueOfSetting = DirectCast(.Value, DropDownValueNew)
-                    result = debugValueOfSetting.Item(TypeSetting.UserSetting)
+                    result = debugValueOfSetting(TypeSetting.UserSetting)
                 End With
 #Else
                 result = CType(Settings.AllSettings(SETTINGID_COPY_PARTS_TO_PARENT_User).Value, DropDownValueNew).Item(TypeSetting.UserSetting)
@@ -354,7 +354,7 @@ Partial Public Class Values
 #If DEBUG Then
                 With Settings.AllSettings(SETTINGID_COPY_PARTS_TO_PARENT_UserGroup)
                     debugValueOfSetting = DirectCast(.Value, DropDownValueNew)
-                    result = debugValueOfSetting.Item(TypeSetting.UserSetting)
+                    result = debugValueOfSetting(TypeSetting.UserSetting)
                 End With
 #Else
                 result = CType(Settings.AllSettings(SETTINGID_COPY_PARTS_TO_PARENT_UserGroup).Value, DropDownValueNew).Item(TypeSetting.UserSetting)
@@ -743,7 +743,7 @@ Partial Public Class Values
         If _GetDefaultTemplateDesign Is Nothing OrElse forceToRefresh Then
             Dim tmpIntegerValue As IntegerValue = CType(Settings.AllSettings(SEARCH_TELLERA_MAXRECORDCOUNTDISPLAY).Value, IntegerValue)
             If Not tmpIntegerValue Is Nothing Then
-                _GetDefaultTemplateDesign = tmpIntegerValue.Item(TypeSetting.AdminSetting)
+                _GetDefaultTemplateDesign = tmpIntegerValue(TypeSetting.AdminSetting)
             End If
         End If
 

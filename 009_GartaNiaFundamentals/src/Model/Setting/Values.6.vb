@@ -22,7 +22,7 @@ Namespace Model.Setting
                 ' Only the user layer of this dropdown is read here; the administrator value is
                 ' not consulted.
                 Dim allValue As DropDownValueNew = Settings.AllSettings(SettingEnum.SecurityPasswordHistoryMaxAge_PasswordHistoryOrder_NumberPasswordsRemembered).Value
-                _GetSettingPasswordPolicyHistoryOrder_MaximumAge = allValue.Item(TypeSetting.UserSetting)
+                _GetSettingPasswordPolicyHistoryOrder_MaximumAge = allValue(TypeSetting.UserSetting)
             End If
 
             ' Once the default is cached it is returned until the next clear, even if the setting
@@ -89,7 +89,7 @@ Namespace Model.Setting
                         ' user settings are allowed for it.
                         If (allValue.IsUserSetting AndAlso allValue.AllowUserSetting) Then
                             'setting ma user setting
-                            Dim usr As Integer = allValue.Item(TypeSetting.UserSetting)
+                            Dim usr As Integer = allValue(TypeSetting.UserSetting)
                             ' A number with no SettingDropDownItemNew member is not cast. The
                             ' administrator value is used instead.
                             If (Not System.Enum.IsDefined(GetType(SettingDropDownItemNew), usr)) Then
@@ -112,7 +112,7 @@ Namespace Model.Setting
                         Dim a1 As Boolean = isSetByGetAllSettingsMethod Or (Not _GetSettingDocument_DefaultPreviewMode.HasValue)
                         If (a1) Then
                             'user setting je vynulovany sa vezme setting administratorskeho nastavenia
-                            _GetSettingDocument_DefaultPreviewMode = allValue.Item(TypeSetting.AdminSetting)
+                            _GetSettingDocument_DefaultPreviewMode = allValue(TypeSetting.AdminSetting)
                         End If
                     End If
                 Catch ex As Exception
@@ -134,7 +134,7 @@ Namespace Model.Setting
             ' Only the user layer is read. No is the default when nothing is cached.
             If (Not _GetSettingExtarct_Attahcments_When_DragDrop_From_Outlook.HasValue) Then
                 Dim allValue As DropDownValueNew = Settings.AllSettings(SettingEnum.Outlook_Extarct_Attahcments_When_DragDrop_From_Outlook).Value
-                _GetSettingExtarct_Attahcments_When_DragDrop_From_Outlook = allValue.Item(TypeSetting.UserSetting)
+                _GetSettingExtarct_Attahcments_When_DragDrop_From_Outlook = allValue(TypeSetting.UserSetting)
             End If
 
             If (Not _GetSettingExtarct_Attahcments_When_DragDrop_From_Outlook.HasValue) Then
@@ -151,7 +151,7 @@ Namespace Model.Setting
             ' Only the user layer is read. No is the default when nothing is cached.
             If (Not _OfficeIntegration_OutlookArchiveSelectLastUsedFolder.HasValue) Then
                 Dim allValue As DropDownValueNew = Settings.AllSettings(SettingEnum.OfficeIntegration_OutlookArchiveSelectLastUsedFolder).Value
-                _OfficeIntegration_OutlookArchiveSelectLastUsedFolder = allValue.Item(TypeSetting.UserSetting)
+                _OfficeIntegration_OutlookArchiveSelectLastUsedFolder = allValue(TypeSetting.UserSetting)
             End If
 
             If (Not _OfficeIntegration_OutlookArchiveSelectLastUsedFolder.HasValue) Then
@@ -179,8 +179,8 @@ Namespace Model.Setting
                         'je to podobne jako GetSettingPasswordPolicyHistoryOrder_NumberPasswordsRemembered 
                     End Try
 
-                    If (intaerVal IsNot Nothing AndAlso intaerVal.Item(TypeSetting.AdminSetting) > 0) Then
-                        _GetSettingTimeout_HeavySqlCommand = intaerVal.Item(TypeSetting.AdminSetting)
+                    If (intaerVal IsNot Nothing AndAlso intaerVal(TypeSetting.AdminSetting) > 0) Then
+                        _GetSettingTimeout_HeavySqlCommand = intaerVal(TypeSetting.AdminSetting)
                     End If
 
                 End If
@@ -210,8 +210,8 @@ Namespace Model.Setting
                         'je to podobne jako GetSettingPasswordPolicyHistoryOrder_NumberPasswordsRemembered 
                     End Try
 
-                    If (intaerVal IsNot Nothing AndAlso intaerVal.Item(TypeSetting.AdminSetting) > 0) Then
-                        _GetSettingAlertSystem_ShowDesktopAlertsSleep = intaerVal.Item(TypeSetting.AdminSetting)
+                    If (intaerVal IsNot Nothing AndAlso intaerVal(TypeSetting.AdminSetting) > 0) Then
+                        _GetSettingAlertSystem_ShowDesktopAlertsSleep = intaerVal(TypeSetting.AdminSetting)
                     End If
 
                 End If
@@ -240,8 +240,8 @@ Namespace Model.Setting
                         'je to podobne jako GetSettingPasswordPolicyHistoryOrder_NumberPasswordsRemembered 
                     End Try
 
-                    If (intaerVal IsNot Nothing AndAlso intaerVal.Item(TypeSetting.AdminSetting) > 0) Then
-                        _GetSettingAlertSystem_RelaodAlertsInfoSleep = intaerVal.Item(TypeSetting.AdminSetting)
+                    If (intaerVal IsNot Nothing AndAlso intaerVal(TypeSetting.AdminSetting) > 0) Then
+                        _GetSettingAlertSystem_RelaodAlertsInfoSleep = intaerVal(TypeSetting.AdminSetting)
                     End If
 
                 End If
@@ -267,7 +267,7 @@ Namespace Model.Setting
             If (Not _GetInstallationId.HasValue) Then
                 Dim intaerVal As IntegerValue = Settings.AllSettings(SettingEnum.InstaldID).Value
                 If (intaerVal IsNot Nothing) Then
-                    _GetInstallationId = intaerVal.Item(TypeSetting.AdminSetting)
+                    _GetInstallationId = intaerVal(TypeSetting.AdminSetting)
                 End If
             End If
             ' A missing setting is reported through ThrowDebugExceptionFromClient. If that call
@@ -295,13 +295,13 @@ Namespace Model.Setting
 
                     ' A stored date at or before General.MIN_DATE, or a failed lookup, counts as
                     ' never checked, and MIN_DATE is cached and returned.
-                    If (dateVal IsNot Nothing AndAlso dateVal.Item(TypeSetting.AdminSetting) > General.MIN_DATE) Then
+                    If (dateVal IsNot Nothing AndAlso dateVal.Item(TypeSetting.AdminSetting) > GartaNia.Fundamentals.General.MIN_DATE) Then
                         _SystemMonitoring_LastDateTimeCheck = dateVal.Item(TypeSetting.AdminSetting)
                     End If
                 End If
 
                 If (Not _SystemMonitoring_LastDateTimeCheck.HasValue) Then
-                    _SystemMonitoring_LastDateTimeCheck = General.MIN_DATE
+                    _SystemMonitoring_LastDateTimeCheck = GartaNia.Fundamentals.General.MIN_DATE
                 End If
 
                 Return _SystemMonitoring_LastDateTimeCheck
@@ -322,13 +322,13 @@ Namespace Model.Setting
 
                     ' A stored date at or before General.MIN_DATE, or a failed lookup, counts as
                     ' never checked, and MIN_DATE is cached and returned.
-                    If (dateVal IsNot Nothing AndAlso dateVal.Item(TypeSetting.AdminSetting) > General.MIN_DATE) Then
+                    If (dateVal IsNot Nothing AndAlso dateVal.Item(TypeSetting.AdminSetting) > GartaNia.Fundamentals.General.MIN_DATE) Then
                         _SystemMonitoring_LastDateTimeCheckOfFreeDiskSpaceOnDocumentStore = dateVal.Item(TypeSetting.AdminSetting)
                     End If
                 End If
 
                 If (Not _SystemMonitoring_LastDateTimeCheckOfFreeDiskSpaceOnDocumentStore.HasValue) Then
-                    _SystemMonitoring_LastDateTimeCheckOfFreeDiskSpaceOnDocumentStore = General.MIN_DATE
+                    _SystemMonitoring_LastDateTimeCheckOfFreeDiskSpaceOnDocumentStore = GartaNia.Fundamentals.General.MIN_DATE
                 End If
 
                 Return _SystemMonitoring_LastDateTimeCheckOfFreeDiskSpaceOnDocumentStore
@@ -366,7 +366,7 @@ Namespace Model.Setting
             ' cached.
             If (Not _GetSetting_Notification_Smtp_Auth_Method.HasValue) Then
                 Dim allValue As DropDownValueNew = Settings.AllSettings(SettingEnum.Notofications_Smtp_Auth_Method_EnabledAuthentication).Value
-                _GetSetting_Notification_Smtp_Auth_Method = allValue.Item(TypeSetting.UserSetting)
+                _GetSetting_Notification_Smtp_Auth_Method = allValue(TypeSetting.UserSetting)
             End If
 
             If (Not _GetSetting_Notification_Smtp_Auth_Method.HasValue) Then
@@ -383,7 +383,7 @@ Namespace Model.Setting
             ' nothing is cached.
             If (Not _GetSetting_Notification_Smtp_SecurityMode.HasValue) Then
                 Dim allValue As DropDownValueNew = Settings.AllSettings(SettingEnum.Notofications_Smtp_Security_Mode).Value
-                _GetSetting_Notification_Smtp_SecurityMode = allValue.Item(TypeSetting.UserSetting)
+                _GetSetting_Notification_Smtp_SecurityMode = allValue(TypeSetting.UserSetting)
             End If
 
             If (Not _GetSetting_Notification_Smtp_SecurityMode.HasValue) Then
@@ -400,7 +400,7 @@ Namespace Model.Setting
             ' Only the user layer is read. No is the default when nothing is cached.
             If (Not _GetAllow_Old_Workflows.HasValue) Then
                 Dim allValue As DropDownValueNew = Settings.AllSettings(SettingEnum.Workflow_Workflow1_Allow_Old_Workflows).Value
-                _GetAllow_Old_Workflows = allValue.Item(TypeSetting.UserSetting)
+                _GetAllow_Old_Workflows = allValue(TypeSetting.UserSetting)
             End If
 
             If (Not _GetAllow_Old_Workflows.HasValue) Then
@@ -424,8 +424,8 @@ Namespace Model.Setting
                         'je to podobne jako GetSettingPasswordPolicyHistoryOrder_NumberPasswordsRemembered 
                     End Try
 
-                    If (intaerVal IsNot Nothing AndAlso intaerVal.Item(TypeSetting.AdminSetting) > 0) Then
-                        _GetSettingTConversation_PagingCountOfItemsByOneLoading = intaerVal.Item(TypeSetting.AdminSetting)
+                    If (intaerVal IsNot Nothing AndAlso intaerVal(TypeSetting.AdminSetting) > 0) Then
+                        _GetSettingTConversation_PagingCountOfItemsByOneLoading = intaerVal(TypeSetting.AdminSetting)
                     End If
 
                 End If
@@ -476,7 +476,7 @@ Namespace Model.Setting
             ' Only the user layer is read. No is the default when nothing is cached.
             If (Not _GetAdobe_API_DefaultCompression.HasValue) Then
                 Dim allValue As DropDownValueNew = Settings.AllSettings(SettingEnum.Adobe_API_Default_Compression).Value
-                _GetAdobe_API_DefaultCompression = allValue.Item(TypeSetting.UserSetting)
+                _GetAdobe_API_DefaultCompression = allValue(TypeSetting.UserSetting)
             End If
 
             If (Not _GetAdobe_API_DefaultCompression.HasValue) Then
@@ -539,7 +539,7 @@ Namespace Model.Setting
                 If (UserDropDoweValue IsNot Nothing) Then
                     Dim isSetByGetAllSettingsMethod As Boolean = False
                     If (UserDropDoweValue.IsUserSetting AndAlso UserDropDoweValue.AllowUserSetting) Then
-                        Dim usr As Integer = UserDropDoweValue.Item(TypeSetting.UserSetting)
+                        Dim usr As Integer = UserDropDoweValue(TypeSetting.UserSetting)
                         ' Only the three listed numbers are taken from the user layer. A value
                         ' equal to SETTING_DROPDOWN_ITEM_NEW_MIN_VALUE, or any other number, falls
                         ' through to the administrator value.
@@ -558,7 +558,7 @@ Namespace Model.Setting
                     Dim needToTakeTheSettingGlobal As Boolean = isSetByGetAllSettingsMethod Or (Not _GetSetting_DirEditing_StandartUserUsed_OfficeDocs.HasValue)
                     If (needToTakeTheSettingGlobal) Then
                         'user setting je vynulovany sa vezme setting administratorskeho nastavenia
-                        _GetSetting_DirEditing_StandartUserUsed_OfficeDocs = UserDropDoweValue.Item(TypeSetting.AdminSetting)
+                        _GetSetting_DirEditing_StandartUserUsed_OfficeDocs = UserDropDoweValue(TypeSetting.AdminSetting)
                     End If
                 End If
             End If
@@ -606,7 +606,7 @@ Namespace Model.Setting
                 If (UserDropDoweValue IsNot Nothing) Then
                     Dim isSetByGetAllSettingsMethod As Boolean = False
                     If (UserDropDoweValue.IsUserSetting AndAlso UserDropDoweValue.AllowUserSetting) Then
-                        Dim usr As Integer = UserDropDoweValue.Item(TypeSetting.UserSetting)
+                        Dim usr As Integer = UserDropDoweValue(TypeSetting.UserSetting)
                         Select Case usr
                             Case SETTING_DROPDOWN_ITEM_NEW_MIN_VALUE
                                 isSetByGetAllSettingsMethod = True
@@ -619,7 +619,7 @@ Namespace Model.Setting
                     Dim needToTakeTheSettingGlobal As Boolean = isSetByGetAllSettingsMethod Or (Not _GetSetting_DirEditing_StandartUserUsed_OtherDocs.HasValue)
                     If (needToTakeTheSettingGlobal) Then
                         'user setting je vynulovany sa vezme setting administratorskeho nastavenia
-                        _GetSetting_DirEditing_StandartUserUsed_OtherDocs = UserDropDoweValue.Item(TypeSetting.AdminSetting)
+                        _GetSetting_DirEditing_StandartUserUsed_OtherDocs = UserDropDoweValue(TypeSetting.AdminSetting)
                     End If
                 End If
             End If
@@ -668,7 +668,7 @@ Namespace Model.Setting
                 If (UserDropDoweValue IsNot Nothing) Then
                     Dim isSetByGetAllSettingsMethod As Boolean = False
                     If (UserDropDoweValue.IsUserSetting AndAlso UserDropDoweValue.AllowUserSetting) Then
-                        Dim usr As Integer = UserDropDoweValue.Item(TypeSetting.UserSetting)
+                        Dim usr As Integer = UserDropDoweValue(TypeSetting.UserSetting)
                         Select Case usr
                             Case SETTING_DROPDOWN_ITEM_NEW_MIN_VALUE
                                 isSetByGetAllSettingsMethod = True
@@ -681,7 +681,7 @@ Namespace Model.Setting
                     Dim needToTakeTheSettingGlobal As Boolean = isSetByGetAllSettingsMethod Or (Not _GetSetting_DirEditing_LoggedUserUsed_OfficeDocs.HasValue)
                     If (needToTakeTheSettingGlobal) Then
                         'user setting je vynulovany sa vezme setting administratorskeho nastavenia
-                        _GetSetting_DirEditing_LoggedUserUsed_OfficeDocs = UserDropDoweValue.Item(TypeSetting.AdminSetting)
+                        _GetSetting_DirEditing_LoggedUserUsed_OfficeDocs = UserDropDoweValue(TypeSetting.AdminSetting)
                     End If
                 End If
             End If
@@ -729,7 +729,7 @@ Namespace Model.Setting
                 If (UserDropDoweValue IsNot Nothing) Then
                     Dim isSetByGetAllSettingsMethod As Boolean = False
                     If (UserDropDoweValue.IsUserSetting AndAlso UserDropDoweValue.AllowUserSetting) Then
-                        Dim usr As Integer = UserDropDoweValue.Item(TypeSetting.UserSetting)
+                        Dim usr As Integer = UserDropDoweValue(TypeSetting.UserSetting)
                         Select Case usr
                             Case SETTING_DROPDOWN_ITEM_NEW_MIN_VALUE
                                 isSetByGetAllSettingsMethod = True
@@ -742,7 +742,7 @@ Namespace Model.Setting
                     Dim needToTakeTheSettingGlobal As Boolean = isSetByGetAllSettingsMethod Or (Not _GetSetting_DirEditing_LoggedUserUsed_OtherDocs.HasValue)
                     If (needToTakeTheSettingGlobal) Then
                         'user setting je vynulovany sa vezme setting administratorskeho nastavenia
-                        _GetSetting_DirEditing_LoggedUserUsed_OtherDocs = UserDropDoweValue.Item(TypeSetting.AdminSetting)
+                        _GetSetting_DirEditing_LoggedUserUsed_OtherDocs = UserDropDoweValue(TypeSetting.AdminSetting)
                     End If
                 End If
             End If
@@ -764,7 +764,7 @@ Namespace Model.Setting
             ' nothing is cached.
             If (Not _GetOutlookExtensionMainMessage.HasValue) Then
                 Dim allValue As DropDownValueNew = Settings.AllSettings(SettingEnum.OutlookExtensionMainMessage).Value
-                _GetOutlookExtensionMainMessage = allValue.Item(TypeSetting.UserSetting)
+                _GetOutlookExtensionMainMessage = allValue(TypeSetting.UserSetting)
             End If
 
             If (Not _GetOutlookExtensionMainMessage.HasValue) Then

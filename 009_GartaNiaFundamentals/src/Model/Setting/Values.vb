@@ -24,7 +24,6 @@ Imports GartaNia.Fundamentals.Model.User
 Namespace Model.Setting
 Partial Public Class Values
 
-    Private Shared _AUTOMATIC_DISCARDING_NUMBER_OF_DAYS As Object
 
     Private Shared _LicenseTypesForCheckList As List(Of LicenseType)
 

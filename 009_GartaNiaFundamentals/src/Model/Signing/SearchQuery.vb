@@ -18,11 +18,11 @@ Namespace Model.Signing
 		''' <summary>
 		''' MIN_DATE and MAX_DATE leave both date ranges open until a bound is set.
 		''' </summary>
-		Private _StartedDateFrom As Date = General.MIN_DATE
-		Private _StartedDateTo As Date = General.MAX_DATE
+		Private _StartedDateFrom As Date = GartaNia.Fundamentals.General.MIN_DATE
+		Private _StartedDateTo As Date = GartaNia.Fundamentals.General.MAX_DATE
 
-		Private _DeadlineDateFrom As Date = General.MIN_DATE
-		Private _DeadlineDateTo As Date = General.MAX_DATE
+		Private _DeadlineDateFrom As Date = GartaNia.Fundamentals.General.MIN_DATE
+		Private _DeadlineDateTo As Date = GartaNia.Fundamentals.General.MAX_DATE
 
 		Private _UserId As Integer = -6
 		Private _SearchUserIdList As String
@@ -67,7 +67,7 @@ Namespace Model.Signing
 			Set(ByVal Value As Date)
 				' Values pass through CorrectDateToDBDate, so the getter may not return exactly
 				' what was assigned. The other three date setters do the same.
-				_StartedDateFrom = General.CorrectDateToDBDate(Value)
+				_StartedDateFrom = GartaNia.Fundamentals.General.CorrectDateToDBDate(Value)
 			End Set
 		End Property
 
@@ -76,7 +76,7 @@ Namespace Model.Signing
 				Return _StartedDateTo
 			End Get
 			Set(ByVal Value As Date)
-				_StartedDateTo = General.CorrectDateToDBDate(Value)
+				_StartedDateTo = GartaNia.Fundamentals.General.CorrectDateToDBDate(Value)
 			End Set
 		End Property
 
@@ -85,7 +85,7 @@ Namespace Model.Signing
 				Return _DeadlineDateFrom
 			End Get
 			Set(ByVal Value As Date)
-				_DeadlineDateFrom = General.CorrectDateToDBDate(Value)
+				_DeadlineDateFrom = GartaNia.Fundamentals.General.CorrectDateToDBDate(Value)
 			End Set
 		End Property
 
@@ -94,7 +94,7 @@ Namespace Model.Signing
 				Return _DeadlineDateTo
 			End Get
 			Set(ByVal Value As Date)
-				_DeadlineDateTo = General.CorrectDateToDBDate(Value)
+				_DeadlineDateTo = GartaNia.Fundamentals.General.CorrectDateToDBDate(Value)
 			End Set
 		End Property
 
@@ -165,10 +165,10 @@ Namespace Model.Signing
 			Try
 				' Dates are tested as near MIN_DATE or MAX_DATE rather than equal to them, so a
 				' bound set close to either extreme still counts as unset.
-				If Not General.IsDateNearExtremDate(StartedDateFrom) Then Return True
-				If Not General.IsDateNearExtremDate(StartedDateTo) Then Return True
-				If Not General.IsDateNearExtremDate(DeadlineDateFrom) Then Return True
-				If Not General.IsDateNearExtremDate(DeadlineDateTo) Then Return True
+				If Not GartaNia.Fundamentals.General.IsDateNearExtremDate(StartedDateFrom) Then Return True
+				If Not GartaNia.Fundamentals.General.IsDateNearExtremDate(StartedDateTo) Then Return True
+				If Not GartaNia.Fundamentals.General.IsDateNearExtremDate(DeadlineDateFrom) Then Return True
+				If Not GartaNia.Fundamentals.General.IsDateNearExtremDate(DeadlineDateTo) Then Return True
 				' Only positive ids count, so the default -6 and 0 both mean no user filter.
 				If UserId > 0 Then Return True
 				If Not String.IsNullOrEmpty(SearchUserIdList) Then Return True
@@ -226,13 +226,13 @@ Namespace Model.Signing
 				If Not currentElement.Attributes("deadlineDateFrom") Is Nothing Then
 					.DeadlineDateFrom = SerializableObject.GetDate(currentElement, "deadlineDateFrom")
 				Else
-					.DeadlineDateFrom = General.MIN_DATE
+					.DeadlineDateFrom = GartaNia.Fundamentals.General.MIN_DATE
 				End If
 
 				If Not currentElement.Attributes("deadlineDateTo") Is Nothing Then
 					.DeadlineDateTo = SerializableObject.GetDate(currentElement, "deadlineDateTo")
 				Else
-					.DeadlineDateTo = General.MAX_DATE
+					.DeadlineDateTo = GartaNia.Fundamentals.General.MAX_DATE
 				End If
 
 				.UserId = SerializableObject.GetInteger(currentElement, "userId")

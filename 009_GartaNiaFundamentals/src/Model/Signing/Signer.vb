@@ -1381,7 +1381,7 @@ Namespace Model.Signing
         nextdigit -= If(nextdigit > 9, 9, 0)
         summed += nextdigit
       Next
-      Return ((10 - summed Mod 10) Mod 10 = Convert.ToInt32(Digits(noOfDigits - 1)))
+      Return ((10 - summed Mod 10) Mod 10 = System.Convert.ToInt32(Digits(noOfDigits - 1)))
     End Function
 
     '''<summary></summary>

@@ -105,7 +105,7 @@ Namespace Model.Signing
 
     Public ReadOnly Property DisplayName() As String
       Get
-        Return GetLabel(Me.RoleName, Me.Provider)
+        Return GartaNia.Fundamentals.Label.GetLabel(Me.RoleName, Me.Provider)
       End Get
     End Property
 
@@ -214,7 +214,7 @@ Namespace Model.Signing
     Public ReadOnly Property ValidationTypeString() As String
       Get
         If ValidationType = -1 Then
-          Return GetLabel("@General_UseSystemSetting")
+          Return GartaNia.Fundamentals.Label.GetLabel("@General_UseSystemSetting")
         Else
           Return EnumValueToLabel.EnumValueToString(CType(ValidationType, SigningEnums.SecurityLevelType))
         End If
@@ -238,9 +238,9 @@ Namespace Model.Signing
     Public ReadOnly Property DigitalValidationTypeString() As String
       Get
         If DigitalValidationType = -1 Then
-          Return GetLabel("@General_UseSystemSetting")
+          Return GartaNia.Fundamentals.Label.GetLabel("@General_UseSystemSetting")
         Else
-          Return GetLabel(EnumValueToLabel.EnumValueToStringNew(CType(DigitalValidationType, SettingDropDownItemNew), True))
+          Return GartaNia.Fundamentals.Label.GetLabel(EnumValueToLabel.EnumValueToStringNew(CType(DigitalValidationType, SettingDropDownItemNew), True))
         End If
       End Get
     End Property

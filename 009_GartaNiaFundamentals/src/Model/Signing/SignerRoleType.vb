@@ -41,7 +41,7 @@ Namespace Model.Signing
     Public Property RoleTypeName() As String
     Public ReadOnly Property DisplayName() As String
       Get
-        Return GetLabel(Me.RoleTypeName, Me.Provider)
+        Return GartaNia.Fundamentals.Label.GetLabel(Me.RoleTypeName, Me.Provider)
       End Get
     End Property
 

@@ -74,7 +74,7 @@ Namespace Model.Subscription
         ''' MaxActionDate starts at General.MIN_DATE. ToXml writes it only when IsCorrectDBDate
         ''' accepts it, so the default never reaches XML.
         ''' </summary>
-        Private _MaxActionDate As Date = General.MIN_DATE
+        Private _MaxActionDate As Date = GartaNia.Fundamentals.General.MIN_DATE
         Public Property MaxActionDate() As Date 
             Get
                 Return Me._MaxActionDate

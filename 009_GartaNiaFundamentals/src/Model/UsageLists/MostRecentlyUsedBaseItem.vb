@@ -216,7 +216,7 @@ Namespace Model.UsageLists
         ''' Same rule as the document overload: the file is checked first, and only file.Id is
         ''' logged, under MostRecentlyUsedId.File.
         ''' </summary>
-        Public Shared Sub LogUsage(provider As Provider, file As Model.Structure.File)
+        Public Shared Sub LogUsage(provider As Provider, file As Model.File)
             If file Is Nothing Then
                 Throw New ArgumentNullException(NameOf(file))
             End If

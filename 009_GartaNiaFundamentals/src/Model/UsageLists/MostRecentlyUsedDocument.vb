@@ -454,9 +454,9 @@ Namespace Model.UsageLists
 			End Set
 		End Property
 
-		Private _DocumentType As DocumentType
+		Private _DocumentType As Enums.DocumentType
 
-		Public Property DocumentType As DocumentType
+		Public Property DocumentType As Enums.DocumentType
 			Get
 				Return _DocumentType
 			End Get

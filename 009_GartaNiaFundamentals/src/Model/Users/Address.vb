@@ -126,7 +126,7 @@ Public Class Address
     End Property
 
     Private _AddressType As AddressBook.AddressType
-    Public Property AddressType As AddressType
+    Public Property AddressType As Model.AddressBook.AddressType
         Get
             ' The type is loaded on first read from _AddressTypeId and then cached. Changing
             ' AddressTypeId afterwards does not refresh it. If LoadById returns Nothing, every
@@ -192,7 +192,7 @@ Public Class Address
             ' Each non-empty part is prefixed with a CRLF, so the result always starts with a line
             ' break. For example, street "Main St 1", zip "1000" and city "Town" give vbCrLf &
             ' "Main St 1" & vbCrLf & "1000 Town". When all parts are empty the result is "".
-            Dim sb As New Text.StringBuilder
+            Dim sb As New System.Text.StringBuilder
             If String.IsNullOrEmpty(addressStr) = False Then
                 sb.Append(vbCrLf & addressStr)
             End If

@@ -631,7 +631,7 @@ Namespace Model.Users
 		Public Function ToDebugString() As String
 			Dim debugString As String = String.Empty
 			Try
-				Dim sb As New Text.StringBuilder()
+				Dim sb As New System.Text.StringBuilder()
 				sb.AppendLine(String.Format("UserId: {0}", UserId.ToString()))
 				If Not String.IsNullOrEmpty(Account) Then
 					sb.AppendLine(String.Format("Account: {0}", Account))

@@ -168,7 +168,7 @@ Namespace Model.WFForm
         ''' Reading PartList always asks for loading, so prefer it over Parts(False) when stored
         ''' parts matter.
         ''' </summary>
-        Public Property PartList As GartaNiaObjectList(Of Part.Part)
+        Public Property PartList As GartaNiaObjectList(Of Part.Part) Implements IObjectWithParts.PartList
             Get
                 Return Parts(True)
             End Get
@@ -319,7 +319,7 @@ Namespace Model.WFForm
         Public Overrides Sub Reload()
         End Sub
 
-        Public Function GetPrimaryKey() As Integer
+        Public Function GetPrimaryKey() As Integer Implements Interfaces.Designer.IEditableObject.GetPrimaryKey
             Return _FormDataId
         End Function
 
@@ -334,12 +334,12 @@ Namespace Model.WFForm
         End Function
 
 #Region "Conversation"
-        Private _ConversationItems As GartaNiaObjectList(Of Conversation)
-        Public Property ConversationItems As GartaNiaObjectList(Of Conversation)
+        Private _ConversationItems As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.ConversationV2.Conversation)
+        Public Property ConversationItems As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.ConversationV2.Conversation) Implements IObjectWithConversations.ConversationItems
             Get
                 Return _ConversationItems
             End Get
-            Set(value As GartaNiaObjectList(Of Conversation))
+            Set(value As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.ConversationV2.Conversation))
                 _ConversationItems = value
             End Set
         End Property

@@ -86,5 +86,43 @@ Namespace Model.Web
             Return FromXml(provider, currentElement)
         End Function
 
+        Public Shared Function LoadById(ByVal provider As Provider, webStyleSheetId As Int32) As GartaNia.Fundamentals.Model.Web.WebColorType
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebColorType.LoadById(webStyleSheetId)
+        End Function
+
+        Public Shared Function LoadByGuid(ByVal provider As Provider, guid As Guid) As GartaNia.Fundamentals.Model.Web.WebColorType
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebColorType.LoadByGuid(guid)
+        End Function
+
+        Public Shared Function LoadAll(ByVal provider As Provider) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Web.WebColorType)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebColorType.LoadAll()
+        End Function
+
+        Public Shared Function LoadInUseItemListByWebColorTypeId(ByVal provider As Provider, webColorTypeId As Int32) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Web.WebInUseItem)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebColorType.LoadInUseItemListByWebColorTypeId(webColorTypeId)
+        End Function
+
+        Public Shared Function Save(ByVal provider As Provider, webColorType As GartaNia.Fundamentals.Model.Web.WebColorType) As Int32
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebColorType.Save(webColorType)
+        End Function
+
+        Public Function Save() As Int32
+            Return Provider.WebColorType.Save(Me)
+        End Function
+
+        Public Shared Sub Delete(ByVal provider As Provider, webColorTypeId As Int32)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            provider.WebColorType.Delete(webColorTypeId)
+        End Sub
+
+        Public Shared Function CheckName(ByVal provider As Provider, WebStyleSheetId As Integer, name As String) As Boolean
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebColorType.CheckName(WebStyleSheetId, name)
+        End Function
     End Class
 End Namespace

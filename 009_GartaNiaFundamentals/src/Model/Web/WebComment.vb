@@ -107,5 +107,53 @@ Namespace Model.Web
             Return FromXml(provider, currentElement)
         End Function
 
+        Public Shared Sub Delete(ByVal provider As Provider, webCommentId As Int32)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            provider.WebComment.Delete(webCommentId)
+        End Sub
+
+        Public Shared Function Save(ByVal provider As Provider, webComment As GartaNia.Fundamentals.Model.Web.WebComment, skipLastEdited As Boolean) As Int32
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebComment.Save(webComment, skipLastEdited)
+        End Function
+
+        Public Function Save(skipLastEdited As Boolean) As Int32
+            Return Provider.WebComment.Save(Me, skipLastEdited)
+        End Function
+
+        Public Shared Function LoadById(ByVal provider As Provider, webCommentId As Int32) As GartaNia.Fundamentals.Model.Web.WebComment
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebComment.LoadById(webCommentId)
+        End Function
+
+        Public Shared Function LoadBranchById(ByVal provider As Provider, webCommentParentId As Int32, webCommentParentType As Int32) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Web.WebComment)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebComment.LoadBranchById(webCommentParentId, webCommentParentType)
+        End Function
+
+        Public Shared Function LoadBranchByIds(ByVal provider As Provider, parentIds As String, parentType As Int32, webCommentCountToLoad As Int32) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Web.WebComment)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebComment.LoadBranchByIds(parentIds, parentType, webCommentCountToLoad)
+        End Function
+
+        Public Shared Function LoadByParentId(ByVal provider As Provider, parentId As Int32, parentType As Int32) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Web.WebComment)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebComment.LoadByParentId(parentId, parentType)
+        End Function
+
+        Public Shared Function LoadAll(ByVal provider As Provider, webSiteId As Int32) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Web.WebComment)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebComment.LoadAll(webSiteId)
+        End Function
+
+        Public Shared Function CheckUrl(ByVal provider As Provider, id As Int32, url As String) As Boolean
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebComment.CheckUrl(id, url)
+        End Function
+
+        Public Shared Function LoadByUrl(ByVal provider As Provider, url As String) As GartaNia.Fundamentals.Model.Web.WebComment
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebComment.LoadByUrl(url)
+        End Function
     End Class
 End Namespace

@@ -98,5 +98,53 @@ Namespace Model.Web
             Return FromXml(provider, currentElement)
         End Function
 
+        Public Shared Sub Delete(ByVal provider As Provider, webFileId As Int32)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            provider.WebFile.Delete(webFileId)
+        End Sub
+
+        Public Shared Function Save(ByVal provider As Provider, webFile As GartaNia.Fundamentals.Model.Web.WebFile) As Int32
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebFile.Save(webFile)
+        End Function
+
+        Public Function Save() As Int32
+            Return Provider.WebFile.Save(Me)
+        End Function
+
+        Public Shared Function LoadById(ByVal provider As Provider, webFileId As Int32, loadData As Boolean) As GartaNia.Fundamentals.Model.Web.WebFile
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebFile.LoadById(webFileId, loadData)
+        End Function
+
+        Public Shared Function LoadByPath(ByVal provider As Provider, webFilePath As String, loadData As Boolean) As GartaNia.Fundamentals.Model.Web.WebFile
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebFile.LoadByPath(webFilePath, loadData)
+        End Function
+
+        Public Shared Function LoadByParent(ByVal provider As Provider, parentId As Int32) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Web.WebFile)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebFile.LoadByParent(parentId)
+        End Function
+
+        Public Shared Function LoadAll(ByVal provider As Provider) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Web.WebFile)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebFile.LoadAll()
+        End Function
+
+        Public Shared Function LoadByGuid(ByVal provider As Provider, webFileGuid As Guid, loadData As Boolean) As GartaNia.Fundamentals.Model.Web.WebFile
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebFile.LoadByGuid(webFileGuid, loadData)
+        End Function
+
+        Public Shared Function LoadDocumentStreamImagesByDocumentId(ByVal provider As Provider, documentId As Integer, loadData As Boolean) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Web.WebFile)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebFile.LoadDocumentStreamImagesByDocumentId(documentId, loadData)
+        End Function
+
+        Public Shared Function LoadDocumentStreamImagesByDocumentIds(ByVal provider As Provider, documentIds As String, loadData As Boolean) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Web.WebFile)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebFile.LoadDocumentStreamImagesByDocumentIds(documentIds, loadData)
+        End Function
     End Class
 End Namespace

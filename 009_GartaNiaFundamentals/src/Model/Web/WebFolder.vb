@@ -68,5 +68,48 @@ Namespace Model.Web
             Return FromXml(provider, currentElement)
         End Function
 
+        Public Shared Sub Delete(ByVal provider As Provider, webFolderId As Int32)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            provider.WebFolder.Delete(webFolderId)
+        End Sub
+
+        Public Shared Function Save(ByVal provider As Provider, webFolder As GartaNia.Fundamentals.Model.Web.WebFolder) As Int32
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebFolder.Save(webFolder)
+        End Function
+
+        Public Function Save() As Int32
+            Return Provider.WebFolder.Save(Me)
+        End Function
+
+        Public Shared Function LoadById(ByVal provider As Provider, webFolderId As Int32) As GartaNia.Fundamentals.Model.Web.WebFolder
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebFolder.LoadById(webFolderId)
+        End Function
+
+        Public Shared Function LoadByPath(ByVal provider As Provider, webFolderPath As String) As GartaNia.Fundamentals.Model.Web.WebFolder
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebFolder.LoadByPath(webFolderPath)
+        End Function
+
+        Public Shared Function GetPathById(ByVal provider As Provider, webFolderId As Int32) As String
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebFolder.GetPathById(webFolderId)
+        End Function
+
+        Public Shared Function LoadByParent(ByVal provider As Provider, parentId As Int32) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Web.WebFolder)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebFolder.LoadByParent(parentId)
+        End Function
+
+        Public Shared Function LoadAll(ByVal provider As Provider) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Web.WebFolder)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebFolder.LoadAll()
+        End Function
+
+        Public Shared Function LoadByGuid(ByVal provider As Provider, webFolderGuid As Guid) As GartaNia.Fundamentals.Model.Web.WebFolder
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebFolder.LoadByGuid(webFolderGuid)
+        End Function
     End Class
 End Namespace

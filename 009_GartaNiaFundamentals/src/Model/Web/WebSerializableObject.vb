@@ -19,12 +19,12 @@ Namespace Model.Web
     Friend Sub New(ByVal useDefaultValues As Boolean)
       MyBase.New
       ' Each instance starts with an empty log and the problem flag cleared.
-      Me.SerializationInfo = New Text.StringBuilder
+      Me.SerializationInfo = New System.Text.StringBuilder
       Me.SerializationProblemExist = False
       Me.SetDefaultValues = useDefaultValues
     End Sub
 
-    Public Property SerializationInfo As Text.StringBuilder = New StringBuilder
+    Public Property SerializationInfo As System.Text.StringBuilder = New StringBuilder
 
     Public Property SetDefaultValues As Boolean
 

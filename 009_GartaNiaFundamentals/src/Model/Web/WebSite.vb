@@ -856,14 +856,14 @@ Namespace Model.Web
 
             If published Then
                 If String.IsNullOrEmpty(Me.CssPath) = False Then
-                    Dim themeCss As WebFile = WebFile.LoadById(Provider, Convert.ToInt32(Me.CssPath), appRoot, relativePath)
+                    Dim themeCss As WebFile = WebFile.LoadById(Provider, System.Convert.ToInt32(Me.CssPath), appRoot, relativePath)
                     If themeCss IsNot Nothing Then
                         Return themeCss.GetVirtualPath(relativePath)
                     End If
                 End If
             Else
                 If String.IsNullOrEmpty(Me.CssPathDraft) = False Then
-                    Dim themeCssDraft As WebFile = WebFile.LoadById(Provider, Convert.ToInt32(Me.CssPathDraft), appRoot, relativePath)
+                    Dim themeCssDraft As WebFile = WebFile.LoadById(Provider, System.Convert.ToInt32(Me.CssPathDraft), appRoot, relativePath)
                     If themeCssDraft IsNot Nothing Then
                         Return themeCssDraft.GetVirtualPath(relativePath)
                     End If
@@ -900,7 +900,7 @@ Namespace Model.Web
         ''' appended in a fixed order, and later rules override earlier ones of equal specificity.
         ''' </summary>
         Public Shared Function GetStyleSheetCssStyles(appRoot As String, relativePath As String, styleSheet As WebStyleSheet, Optional generateBackgrounds As Boolean = True, Optional generateCanvas As Boolean = True) As String
-            Dim sb As New Text.StringBuilder("")
+            Dim sb As New System.Text.StringBuilder("")
             sb.AppendLine(GetPageCssTemplate())
             If (generateCanvas) Then
                 sb.AppendLine(GenerateCanvasCss(styleSheet.WebSiteThemeLayout))
@@ -954,7 +954,7 @@ Namespace Model.Web
         ''' theme colours. An empty value or "#" gives "transparent".
         ''' </summary>
         Public Shared Function GetPopularColorStyles(webSiteThemePopular As WebSiteThemePopular) As String
-            Dim sb As New Text.StringBuilder()
+            Dim sb As New System.Text.StringBuilder()
             For Each varItem As KeyValuePair(Of String, String) In webSiteThemePopular.CssVariables
                 Dim colorRegex As Regex = New Regex("\#[0-9a-fA-F]{6}", RegexOptions.IgnoreCase Or RegexOptions.IgnorePatternWhitespace)
                 Dim color As String = GetCorrectColor(varItem.Value)
@@ -972,7 +972,7 @@ Namespace Model.Web
         ''' class exists for them.
         ''' </summary>
         Public Shared Function GetStyleSheetColorStyles(webStyleSheet As WebStyleSheet) As String
-            Dim sb As New Text.StringBuilder()
+            Dim sb As New System.Text.StringBuilder()
             For Each webStyleSheetColor As WebStyleSheetColor In webStyleSheet.WebStyleSheetColors
                 Dim normalColor As String = GetCorrectColor(webStyleSheetColor.NormalValue)
                 If Not String.IsNullOrEmpty(normalColor) AndAlso normalColor <> "transparent" Then
@@ -1027,7 +1027,7 @@ Namespace Model.Web
         ''' auto side margins.
         ''' </summary>
         Public Shared Function GenerateCanvasCss(layout As WebSiteThemeLayout) As String
-            Dim sb As New Text.StringBuilder()
+            Dim sb As New System.Text.StringBuilder()
             sb.AppendLine("#canvas {")
             If layout.CanvasAlignment = WebSiteThemeLayoutAlignmentType.Center Then sb.AppendLine("margin:0px auto;")
             If (layout.CanvasMinWidth > 0) Then sb.AppendLine(String.Format("min-width:{0}px;", layout.CanvasMinWidth))
@@ -1056,11 +1056,11 @@ Namespace Model.Web
                     webSiteThemeLayout = webSite.MasterPage.StyleSheet.WebSiteThemeLayout
                 End If
             End If
-            Dim sb As New Text.StringBuilder("")
+            Dim sb As New System.Text.StringBuilder("")
             sb.AppendLine(GetStyleSheetCssStyles(appRoot, relativePath, webSite.StyleSheet, False, False))
             sb.AppendLine(GetStylesForLightText(webSite.StyleSheet))
 
-            Dim cssBaseImportRules As New Text.StringBuilder("")
+            Dim cssBaseImportRules As New System.Text.StringBuilder("")
             ' Uses the same @import hoisting as GenerateCss, for the same reason.
             For Each cssBaseImportMatch As Match In MatchCssImportRule.Matches(sb.ToString)
                 cssBaseImportRules.AppendLine(cssBaseImportMatch.Value)
@@ -1078,7 +1078,7 @@ Namespace Model.Web
         ''' </summary>
         Public Shared Function GetStylesForLightText(styleSheet As WebStyleSheet) As String
             Dim darkBackgroundColor As String = DarkBackgroundColorForLightText
-            Dim sb As New Text.StringBuilder()
+            Dim sb As New System.Text.StringBuilder()
             sb.AppendLine("body { ")
             sb.AppendLine(String.Format("background-color: {0};", darkBackgroundColor))
             sb.AppendLine(" }")
@@ -1138,7 +1138,7 @@ Namespace Model.Web
         Public Shared Function GenerateCssStylesForContent(webSite As WebSite, Optional published As Boolean = True) As String
             Dim webStyleSheet As WebStyleSheet = If(webSite.StyleSheetId > 0, webSite.StyleSheet, If(published, webSite.MasterPage.StyleSheet, webSite.MasterPageDraft.StyleSheet))
             Dim bodyItem = (From item In webStyleSheet.WebStyleSheetItems Where item.Type = WebStyleSheetItemType.Body).First
-            Dim sb As New Text.StringBuilder
+            Dim sb As New System.Text.StringBuilder
             If bodyItem.FontSize > 0 Then
                 sb.AppendLine("body { ")
                 sb.AppendLine("font-size: " & bodyItem.FontSize.ToString & "px !important;")
@@ -1299,7 +1299,7 @@ Namespace Model.Web
 
         Private Function GetWebMenuDesignHoverStyle(webMenuDesign As WebMenuDesign, cssStyleName As String) As String
             If webMenuDesign Is Nothing Then Return String.Empty
-            Dim newCssString As New Text.StringBuilder()
+            Dim newCssString As New System.Text.StringBuilder()
             If webMenuDesign.UseHoverItemDesign Then
                 newCssString.AppendLine(String.Format("{0} a.webmenulink div.wmnormalitem ", cssStyleName))
                 newCssString.AppendLine("{ display: block; }")
@@ -1353,7 +1353,7 @@ Namespace Model.Web
             Dim green As Integer = htmlColor.G
             Dim blue As Integer = htmlColor.B
             ' Convert.ToInt32 rounds to the nearest integer, and halves go to the even number.
-            Return Convert.ToInt32(0.3 * red + 0.6 * green + 0.1 * blue)
+            Return System.Convert.ToInt32(0.3 * red + 0.6 * green + 0.1 * blue)
         End Function
 
         ''' <summary>
@@ -1374,9 +1374,9 @@ Namespace Model.Web
             End If
             If hexValue.Length <> 6 OrElse Not Regex.IsMatch(hexValue, "^[0-9A-Fa-f]{6}$") Then Return "#000000"
 
-            Dim red As Integer = Convert.ToInt32(hexValue.Substring(0, 2), 16)
-            Dim green As Integer = Convert.ToInt32(hexValue.Substring(2, 2), 16)
-            Dim blue As Integer = Convert.ToInt32(hexValue.Substring(4, 2), 16)
+            Dim red As Integer = System.Convert.ToInt32(hexValue.Substring(0, 2), 16)
+            Dim green As Integer = System.Convert.ToInt32(hexValue.Substring(2, 2), 16)
+            Dim blue As Integer = System.Convert.ToInt32(hexValue.Substring(4, 2), 16)
             red = ClampByte(red + offset)
             green = ClampByte(green + offset)
             blue = ClampByte(blue + offset)
@@ -1573,7 +1573,7 @@ Namespace Model.Web
         ''' colors by type id and variant.
         ''' </summary>
         Public Shared Function GenerateTextCssStyles(webStyleSheetItem As WebStyleSheetItem, colors As GartaNiaObjectList(Of WebStyleSheetColor)) As String
-            Dim result As New Text.StringBuilder("")
+            Dim result As New System.Text.StringBuilder("")
             ' Without a custom line height, "normal" is written. With one, a LineHeight of 0
             ' writes nothing, and other values are hundredths: 150 gives "line-height: 1.5;". The
             ' invariant culture keeps the decimal point under any server locale.
@@ -1623,7 +1623,7 @@ Namespace Model.Web
         ''' shadow come from the normal rule.
         ''' </summary>
         Public Shared Function GenerateHoverLinkCssStyles(webStyleSheetItem As WebStyleSheetItem, colors As GartaNiaObjectList(Of WebStyleSheetColor)) As String
-            Dim result As New Text.StringBuilder("")
+            Dim result As New System.Text.StringBuilder("")
             result.AppendLine(String.Format("font-style: {0};",
                                             If(webStyleSheetItem.HoverItalic, "italic", "normal")
                                             ))
@@ -1642,7 +1642,7 @@ Namespace Model.Web
         End Function
 
         Public Shared Function GenerateVisitedLinkCssStyles(webStyleSheetItem As WebStyleSheetItem, colors As GartaNiaObjectList(Of WebStyleSheetColor)) As String
-            Dim result As New Text.StringBuilder("")
+            Dim result As New System.Text.StringBuilder("")
             result.AppendLine(String.Format("font-style: {0};",
                                             If(webStyleSheetItem.VisitedItalic, "italic", "normal")
                                             ))
@@ -1666,7 +1666,7 @@ Namespace Model.Web
         ''' and tables.
         ''' </summary>
         Public Shared Function GenerateHeadingCssStyles(headingSelector As String, webStyleSheetItem As WebStyleSheetItem, includeTextPreview As Boolean, colors As GartaNiaObjectList(Of WebStyleSheetColor), appRoot As String, relativePath As String) As String
-            Dim result As New Text.StringBuilder("")
+            Dim result As New System.Text.StringBuilder("")
             Dim areaDesign As WebPartAreaDesign = webStyleSheetItem.WebPartAreaDesigns(0)
 
             result.AppendLine(String.Format("{0} {{ ", headingSelector))
@@ -1695,7 +1695,7 @@ Namespace Model.Web
         End Function
 
         Public Shared Function GenerateBodyCssStyles(bodySelector As String, webStyleSheetItem As WebStyleSheetItem, colors As GartaNiaObjectList(Of WebStyleSheetColor)) As String
-            Dim result As New Text.StringBuilder("")
+            Dim result As New System.Text.StringBuilder("")
             result.AppendLine(String.Format("{0} {{ ", bodySelector))
             result.AppendLine(GenerateTextCssStyles(webStyleSheetItem, colors))
             result.AppendLine(" }")
@@ -1704,7 +1704,7 @@ Namespace Model.Web
         End Function
 
         Public Shared Function GenerateImgCssStyles(imgSelector As String, webStyleSheetItem As WebStyleSheetItem, colors As GartaNiaObjectList(Of WebStyleSheetColor), appRoot As String, relativePath As String) As String
-            Dim result As New Text.StringBuilder("")
+            Dim result As New System.Text.StringBuilder("")
             Dim areaDesign As WebPartAreaDesign = webStyleSheetItem.WebPartAreaDesigns(0)
 
             result.AppendLine(String.Format("{0} {{ ", imgSelector))
@@ -1720,7 +1720,7 @@ Namespace Model.Web
         ''' properties.
         ''' </summary>
         Public Shared Function GenerateTableCssStyles(tableSelector As String, webStyleSheetItem As WebStyleSheetItem, colors As GartaNiaObjectList(Of WebStyleSheetColor), appRoot As String, relativePath As String) As String
-            Dim result As New Text.StringBuilder("")
+            Dim result As New System.Text.StringBuilder("")
 
             result.AppendLine(String.Format("{0} {{ ", tableSelector))
             result.AppendLine(String.Format("border-spacing: {0}px {1}px;", webStyleSheetItem.HorizontalBorderSpacing, webStyleSheetItem.VerticalBorderSpacing))
@@ -1739,7 +1739,7 @@ Namespace Model.Web
         End Function
 
         Public Shared Function GenerateLinkCssStyles(linkSelector As String, webStyleSheetItem As WebStyleSheetItem, colors As GartaNiaObjectList(Of WebStyleSheetColor)) As String
-            Dim result As New Text.StringBuilder("")
+            Dim result As New System.Text.StringBuilder("")
 
             result.AppendLine(String.Format("{0} {{ ", linkSelector))
             result.AppendLine(GenerateTextCssStyles(webStyleSheetItem, colors))
@@ -1755,7 +1755,7 @@ Namespace Model.Web
         End Function
 
         Public Shared Function GenerateParagraphCssStyles(paragraphSelector As String, webStyleSheetItem As WebStyleSheetItem, colors As GartaNiaObjectList(Of WebStyleSheetColor)) As String
-            Dim result As New Text.StringBuilder("")
+            Dim result As New System.Text.StringBuilder("")
 
             ' Only the top margin is emitted. With 0, "" is returned and the reset's zero margin
             ' applies.
@@ -1773,7 +1773,7 @@ Namespace Model.Web
         Public Shared Function GenerateListCssStyles(listSelector As String, webStyleSheetItem As WebStyleSheetItem, colors As GartaNiaObjectList(Of WebStyleSheetColor), appRoot As String, relativePath As String) As String
             Dim areaDesignUlOl As WebPartAreaDesign = webStyleSheetItem.WebPartAreaDesigns(0)
             Dim areaDesignLi As WebPartAreaDesign = webStyleSheetItem.WebPartAreaDesigns(1)
-            Dim result As New Text.StringBuilder("")
+            Dim result As New System.Text.StringBuilder("")
 
             result.AppendLine(String.Format("{0} {{ ", listSelector))
 
@@ -1799,7 +1799,7 @@ Namespace Model.Web
         ''' side is above 0. A border is written for each side whose size is above 0.
         ''' </summary>
         Public Shared Function GenerateBoxPropertiesCssStyles(webpartAreaDesign As WebPartAreaDesign, colors As GartaNiaObjectList(Of WebStyleSheetColor), appRoot As String, relativePath As String) As String
-            Dim cssStyle As New Text.StringBuilder("")
+            Dim cssStyle As New System.Text.StringBuilder("")
             If webpartAreaDesign.TopSideDesign.Margin > 0 OrElse webpartAreaDesign.RightSideDesign.Margin > 0 OrElse webpartAreaDesign.BottomSideDesign.Margin > 0 OrElse webpartAreaDesign.LeftSideDesign.Margin > 0 Then
                 cssStyle.AppendLine(String.Format("margin:{0}px {1}px {2}px {3}px;",
                 webpartAreaDesign.TopSideDesign.Margin,
@@ -1911,7 +1911,7 @@ Namespace Model.Web
         ''' "transparent" counts as no colour.
         ''' </summary>
         Public Shared Function GenerateBackgroundImagesCssStyles(selector As String, webStyleSheetItem As WebStyleSheetItem, colors As GartaNiaObjectList(Of WebStyleSheetColor), appRoot As String, relativePath As String) As String
-            Dim result As New Text.StringBuilder("")
+            Dim result As New System.Text.StringBuilder("")
 
             Dim bgColorValue As String = WebStyleSheetColor.GetColorValueByItsIdAndVariant(webStyleSheetItem.WebColorTypeId, webStyleSheetItem.WebColorVariant, colors)
             If String.IsNullOrEmpty(bgColorValue) OrElse bgColorValue = "transparent" Then
@@ -1934,14 +1934,14 @@ Namespace Model.Web
         Private Shared Function GenerateCss(appRoot As String, relativePath As String, webSite As WebSite, Optional published As Boolean = True) As String
             If webSite.StyleSheet Is Nothing Then Return ""
 
-            Dim sb As New Text.StringBuilder("")
+            Dim sb As New System.Text.StringBuilder("")
 
             sb.AppendLine(GetStyleSheetCssStyles(appRoot, relativePath, webSite.StyleSheet))
             sb.AppendLine(GenerateWebMenuItemStyles(webSite.StyleSheet))
 
             ' CSS ignores an @import placed after other rules, so every @import is moved to the
             ' top, including any in custom CSS text.
-            Dim cssBaseImportRules As New Text.StringBuilder("")
+            Dim cssBaseImportRules As New System.Text.StringBuilder("")
             For Each cssBaseImportMatch As Match In MatchCssImportRule.Matches(sb.ToString)
                 cssBaseImportRules.AppendLine(cssBaseImportMatch.Value)
             Next
@@ -1955,7 +1955,7 @@ Namespace Model.Web
         ''' with the same specificity as the first rule, so it takes precedence over "none".
         ''' </summary>
         Private Shared Function GenerateWebMenuItemStyles(styleSheet As WebStyleSheet) As String
-            Dim sb As New Text.StringBuilder("")
+            Dim sb As New System.Text.StringBuilder("")
             Dim bodyItem = (From item In styleSheet.WebStyleSheetItems Where item.Type = WebStyleSheetItemType.Body).First
             sb.AppendLine("a.webmenulink { text-decoration: none; }")
             sb.AppendLine(GenerateBodyCssStyles("a.webmenulink, a.webmenulink:visited, a.webmenulink:hover, .design_wmactiveitem_preview, .design_wmdisableditem_preview", (From item In styleSheet.WebStyleSheetItems Where item.Type = WebStyleSheetItemType.Body).First, styleSheet.WebStyleSheetColors))

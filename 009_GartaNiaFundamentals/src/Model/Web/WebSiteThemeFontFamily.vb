@@ -71,5 +71,38 @@ Namespace Model.Web
             Return FromXml(provider, currentElement)
         End Function
 
+        Public Shared Function LoadById(ByVal provider As Provider, webSiteThemeId As Integer) As GartaNia.Fundamentals.Model.Web.WebSiteThemeFontFamily
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebSiteThemeFontFamily.LoadById(webSiteThemeId)
+        End Function
+
+        Public Shared Function LoadByGuid(ByVal provider As Provider, webSiteThemeGuid As Guid) As GartaNia.Fundamentals.Model.Web.WebSiteThemeFontFamily
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebSiteThemeFontFamily.LoadByGuid(webSiteThemeGuid)
+        End Function
+
+        Public Shared Function LoadAll(ByVal provider As Provider) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Web.WebSiteThemeFontFamily)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebSiteThemeFontFamily.LoadAll()
+        End Function
+
+        Public Shared Function CheckName(ByVal provider As Provider, id As Integer, name As String) As Boolean
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebSiteThemeFontFamily.CheckName(id, name)
+        End Function
+
+        Public Shared Function Save(ByVal provider As Provider, webSite As GartaNia.Fundamentals.Model.Web.WebSiteThemeFontFamily) As Integer
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebSiteThemeFontFamily.Save(webSite)
+        End Function
+
+        Public Function Save() As Integer
+            Return Provider.WebSiteThemeFontFamily.Save(Me)
+        End Function
+
+        Public Shared Sub Delete(ByVal provider As Provider, webSiteThemeFontFamilyId As Integer)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            provider.WebSiteThemeFontFamily.Delete(webSiteThemeFontFamilyId)
+        End Sub
     End Class
 End Namespace

@@ -128,5 +128,33 @@ Namespace Model.Web
             Return FromXml(provider, currentElement)
         End Function
 
+        Public Shared Function LoadById(ByVal provider As Provider, webSiteThemeLayoutId As Integer) As GartaNia.Fundamentals.Model.Web.WebSiteThemeLayout
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebSiteThemeLayout.LoadById(webSiteThemeLayoutId)
+        End Function
+
+        Public Shared Function LoadAll(ByVal provider As Provider) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Web.WebSiteThemeLayout)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebSiteThemeLayout.LoadAll()
+        End Function
+
+        Public Shared Function CheckName(ByVal provider As Provider, id As Integer, name As String) As Boolean
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebSiteThemeLayout.CheckName(id, name)
+        End Function
+
+        Public Shared Function Save(ByVal provider As Provider, webSiteThemeLayout As GartaNia.Fundamentals.Model.Web.WebSiteThemeLayout) As Integer
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebSiteThemeLayout.Save(webSiteThemeLayout)
+        End Function
+
+        Public Function Save() As Integer
+            Return Provider.WebSiteThemeLayout.Save(Me)
+        End Function
+
+        Public Shared Sub Delete(ByVal provider As Provider, webSiteThemeLayoutId As Integer)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            provider.WebSiteThemeLayout.Delete(webSiteThemeLayoutId)
+        End Sub
     End Class
 End Namespace

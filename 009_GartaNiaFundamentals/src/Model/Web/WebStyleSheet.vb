@@ -6,7 +6,7 @@ Namespace Model.Web
     ''' WebStyleSheet record. Written from its callers and from the providers that load and save it
     ''' (property names and types as those providers read and write them).
     ''' </summary>
-    Public Class WebStyleSheet
+    Partial Public Class WebStyleSheet
         Inherits GartaNiaObject
 
         Protected Sub New()
@@ -71,5 +71,38 @@ Namespace Model.Web
             Return FromXml(provider, currentElement)
         End Function
 
+        Public Shared Function LoadById(ByVal provider As Provider, webStyleSheetId As Integer) As GartaNia.Fundamentals.Model.Web.WebStyleSheet
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebStyleSheet.LoadById(webStyleSheetId)
+        End Function
+
+        Public Shared Function LoadByFontFamilyId(ByVal provider As Provider, fontFamilyId As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Web.WebStyleSheet)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebStyleSheet.LoadByFontFamilyId(fontFamilyId)
+        End Function
+
+        Public Shared Function LoadAll(ByVal provider As Provider) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Web.WebStyleSheet)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebStyleSheet.LoadAll()
+        End Function
+
+        Public Shared Function Save(ByVal provider As Provider, webStyleSheet As GartaNia.Fundamentals.Model.Web.WebStyleSheet, skipLastEdited As Boolean) As Integer
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebStyleSheet.Save(webStyleSheet, skipLastEdited)
+        End Function
+
+        Public Function Save(skipLastEdited As Boolean) As Integer
+            Return Provider.WebStyleSheet.Save(Me, skipLastEdited)
+        End Function
+
+        Public Shared Sub Delete(ByVal provider As Provider, webStyleSheetId As Integer)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            provider.WebStyleSheet.Delete(webStyleSheetId)
+        End Sub
+
+        Public Shared Function CheckName(ByVal provider As Provider, WebStyleSheetId As Integer, name As String) As Boolean
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebStyleSheet.CheckName(WebStyleSheetId, name)
+        End Function
     End Class
 End Namespace

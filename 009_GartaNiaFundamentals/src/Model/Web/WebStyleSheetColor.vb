@@ -6,7 +6,7 @@ Namespace Model.Web
     ''' WebStyleSheetColor record. Written from its callers and from the providers that load and save it
     ''' (property names and types as those providers read and write them).
     ''' </summary>
-    Public Class WebStyleSheetColor
+    Partial Public Class WebStyleSheetColor
         Inherits GartaNiaObject
 
         Protected Sub New()
@@ -89,5 +89,28 @@ Namespace Model.Web
             Return FromXml(provider, currentElement)
         End Function
 
+        Public Shared Function LoadById(ByVal provider As Provider, webStyleSheetItemId As Integer) As GartaNia.Fundamentals.Model.Web.WebStyleSheetColor
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebStyleSheetColor.LoadById(webStyleSheetItemId)
+        End Function
+
+        Public Shared Function LoadByWebStyleSheetId(ByVal provider As Provider, webStyleSheetId As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Web.WebStyleSheetColor)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebStyleSheetColor.LoadByWebStyleSheetId(webStyleSheetId)
+        End Function
+
+        Public Shared Function Save(ByVal provider As Provider, webStyleSheetItem As GartaNia.Fundamentals.Model.Web.WebStyleSheetColor) As Integer
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebStyleSheetColor.Save(webStyleSheetItem)
+        End Function
+
+        Public Function Save() As Integer
+            Return Provider.WebStyleSheetColor.Save(Me)
+        End Function
+
+        Public Shared Sub Delete(ByVal provider As Provider, webStyleSheetItemId As Integer)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            provider.WebStyleSheetColor.Delete(webStyleSheetItemId)
+        End Sub
     End Class
 End Namespace

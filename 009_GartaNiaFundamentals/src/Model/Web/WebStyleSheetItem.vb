@@ -6,7 +6,7 @@ Namespace Model.Web
     ''' WebStyleSheetItem record. Written from its callers and from the providers that load and save it
     ''' (property names and types as those providers read and write them).
     ''' </summary>
-    Public Class WebStyleSheetItem
+    Partial Public Class WebStyleSheetItem
         Inherits GartaNiaObject
 
         Protected Sub New()
@@ -170,5 +170,28 @@ Namespace Model.Web
             Return FromXml(provider, currentElement)
         End Function
 
+        Public Shared Function LoadById(ByVal provider As Provider, webStyleSheetItemId As Integer) As GartaNia.Fundamentals.Model.Web.WebStyleSheetItem
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebStyleSheetItem.LoadById(webStyleSheetItemId)
+        End Function
+
+        Public Shared Function LoadByWebStyleSheetId(ByVal provider As Provider, webStyleSheetId As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Web.WebStyleSheetItem)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebStyleSheetItem.LoadByWebStyleSheetId(webStyleSheetId)
+        End Function
+
+        Public Shared Function Save(ByVal provider As Provider, webStyleSheetItem As GartaNia.Fundamentals.Model.Web.WebStyleSheetItem) As Integer
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebStyleSheetItem.Save(webStyleSheetItem)
+        End Function
+
+        Public Function Save() As Integer
+            Return Provider.WebStyleSheetItem.Save(Me)
+        End Function
+
+        Public Shared Sub Delete(ByVal provider As Provider, webStyleSheetItemId As Integer)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            provider.WebStyleSheetItem.Delete(webStyleSheetItemId)
+        End Sub
     End Class
 End Namespace

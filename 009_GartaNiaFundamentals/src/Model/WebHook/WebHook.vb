@@ -71,5 +71,43 @@ Namespace Model.WebHook
             Return FromXml(provider, currentElement)
         End Function
 
+        Public Shared Function Save(ByVal provider As Provider, webhook As GartaNia.Fundamentals.Model.WebHook.WebHook) As Int32
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebHook.Save(webhook)
+        End Function
+
+        Public Function Save() As Int32
+            Return Provider.WebHook.Save(Me)
+        End Function
+
+        Public Shared Function LoadAll(ByVal provider As Provider) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.WebHook.WebHook)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebHook.LoadAll()
+        End Function
+
+        Public Shared Function LoadById(ByVal provider As Provider, webHookId As Int32) As GartaNia.Fundamentals.Model.WebHook.WebHook
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebHook.LoadById(webHookId)
+        End Function
+
+        Public Shared Function LoadByTableIdListIDs(ByVal provider As Provider, idList As String, tableId As TableId) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.WebHook.WebHook)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebHook.LoadByTableIdListIDs(idList, tableId)
+        End Function
+
+        Public Shared Function LoadAllHomogeneous(ByVal provider As Provider, tableId As TableId, eventType As WebHookEventType, typeId As Int32) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.WebHook.WebHook)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebHook.LoadAllHomogeneous(tableId, eventType, typeId)
+        End Function
+
+        Public Shared Sub Delete(ByVal provider As Provider, webHookId As Int32)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            provider.WebHook.Delete(webHookId)
+        End Sub
+
+        Public Shared Function IsValidName(ByVal provider As Provider, name As String, webHookId As Int32) As Boolean
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebHook.IsValidName(name, webHookId)
+        End Function
     End Class
 End Namespace

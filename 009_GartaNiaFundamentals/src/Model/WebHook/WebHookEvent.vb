@@ -95,5 +95,28 @@ Namespace Model.WebHook
             Return FromXml(provider, currentElement)
         End Function
 
+        Public Shared Function Save(ByVal provider As Provider, webhook As GartaNia.Fundamentals.Model.WebHook.WebHookEvent) As Int32
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebHookEvent.Save(webhook)
+        End Function
+
+        Public Function Save() As Int32
+            Return Provider.WebHookEvent.Save(Me)
+        End Function
+
+        Public Shared Function LoadAllByWebHookId(ByVal provider As Provider, webhookId As Int32, Optional webhookEventStartId As Integer = Nothing, Optional ByRef webhookEventsCount As Integer = Nothing) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.WebHook.WebHookEvent)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebHookEvent.LoadAllByWebHookId(webhookId, webhookEventStartId, webhookEventsCount)
+        End Function
+
+        Public Shared Function LoadAllPending(ByVal provider As Provider) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.WebHook.WebHookEvent)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            Return provider.WebHookEvent.LoadAllPending()
+        End Function
+
+        Public Shared Sub DeleteObsolete(ByVal provider As Provider)
+            If provider Is Nothing Then Throw New ArgumentNullException("provider")
+            provider.WebHookEvent.DeleteObsolete()
+        End Sub
     End Class
 End Namespace

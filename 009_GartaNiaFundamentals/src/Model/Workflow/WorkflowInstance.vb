@@ -161,7 +161,7 @@ Namespace Model.Workflow
     ''' Starts at MIN_DATE so that SaveStartedInformation accepts a fresh instance. Any later date
     ''' marks the instance as started.
     ''' </summary>
-    Private _Started As Date = MIN_DATE
+    Private _Started As Date = GartaNia.Fundamentals.General.MIN_DATE
     Public Property Started() As Date
       Get
         Return _Started
@@ -411,7 +411,7 @@ Namespace Model.Workflow
     Public Sub SaveStartedInformation()
       ' Allowed once only. The time the provider returns becomes Started, so a second call finds a
       ' date after MIN_DATE and throws.
-      If (Me.Started <= MIN_DATE) Then
+      If (Me.Started <= GartaNia.Fundamentals.General.MIN_DATE) Then
         Me.Started = Me.Provider.WorkflowInstance.SaveStartedInformation(Me)
       Else
         Throw New Exception("SaveStartedInformation: Insatance has already been started")
@@ -424,7 +424,7 @@ Namespace Model.Workflow
     Public Sub SaveCompletedInformation(isTerminated As Boolean)
       ' Completion follows the same one-time rule. isTerminated is passed through to the provider,
       ' and the time it returns becomes Completed.
-      If (Me.Completed <= MIN_DATE) Then
+      If (Me.Completed <= GartaNia.Fundamentals.General.MIN_DATE) Then
         Me.Completed = Me.Provider.WorkflowInstance.SaveCompletedInformation(Me, isTerminated)
       Else
         Throw New Exception("SaveCompletedInformation: Instance has already been completed")

@@ -45,13 +45,30 @@ Namespace My.Resources
                 resourceCulture = value
             End Set
         End Property
+
+        ''' <summary>
+        ''' The pictures of this part came without their .resx: a resource that is absent gives a blank
+        ''' placeholder of the size its name tells (32x32, else 16x16).
+        ''' </summary>
+        Private Function GetPicture(ByVal name As String) As Object
+            Dim obj As Object = Nothing
+            Try
+                obj = ResourceManager.GetObject(name, resourceCulture)
+            Catch ex As Global.System.Resources.MissingManifestResourceException
+            End Try
+            If obj Is Nothing Then
+                Dim side As Integer = If(name.EndsWith("32x32"), 32, 16)
+                obj = New Global.System.Drawing.Bitmap(side, side)
+            End If
+            Return obj
+        End Function
         
         '''<summary>
         '''  Sucht eine lokalisierte Ressource vom Typ System.Drawing.Bitmap.
         '''</summary>
         Friend ReadOnly Property Cancel_16x16() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = ResourceManager.GetObject("Cancel_16x16", resourceCulture)
+                Dim obj As Object = GetPicture("Cancel_16x16")
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
@@ -61,7 +78,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property ColorPicker_Brush_16x16() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = ResourceManager.GetObject("ColorPicker_Brush_16x16", resourceCulture)
+                Dim obj As Object = GetPicture("ColorPicker_Brush_16x16")
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
@@ -71,7 +88,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property ColorPicker_Text_16x16() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = ResourceManager.GetObject("ColorPicker_Text_16x16", resourceCulture)
+                Dim obj As Object = GetPicture("ColorPicker_Text_16x16")
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
@@ -81,7 +98,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property Copy_16x16() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = ResourceManager.GetObject("Copy_16x16", resourceCulture)
+                Dim obj As Object = GetPicture("Copy_16x16")
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
@@ -91,7 +108,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property Cut_16x16() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = ResourceManager.GetObject("Cut_16x16", resourceCulture)
+                Dim obj As Object = GetPicture("Cut_16x16")
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
@@ -101,7 +118,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property Font_Bold_16x16() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = ResourceManager.GetObject("Font_Bold_16x16", resourceCulture)
+                Dim obj As Object = GetPicture("Font_Bold_16x16")
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
@@ -111,7 +128,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property Font_Italic_16x16() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = ResourceManager.GetObject("Font_Italic_16x16", resourceCulture)
+                Dim obj As Object = GetPicture("Font_Italic_16x16")
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
@@ -121,7 +138,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property Font_Strike_16x16() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = ResourceManager.GetObject("Font_Strike_16x16", resourceCulture)
+                Dim obj As Object = GetPicture("Font_Strike_16x16")
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
@@ -131,7 +148,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property Font_Underline_16x16() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = ResourceManager.GetObject("Font_Underline_16x16", resourceCulture)
+                Dim obj As Object = GetPicture("Font_Underline_16x16")
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
@@ -141,7 +158,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property FontAligne_Center_16x16() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = ResourceManager.GetObject("FontAligne_Center_16x16", resourceCulture)
+                Dim obj As Object = GetPicture("FontAligne_Center_16x16")
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
@@ -151,7 +168,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property FontAligne_Left_16x16() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = ResourceManager.GetObject("FontAligne_Left_16x16", resourceCulture)
+                Dim obj As Object = GetPicture("FontAligne_Left_16x16")
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
@@ -161,7 +178,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property FontAligne_Right_16x16() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = ResourceManager.GetObject("FontAligne_Right_16x16", resourceCulture)
+                Dim obj As Object = GetPicture("FontAligne_Right_16x16")
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
@@ -171,7 +188,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property Paste_16x16() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = ResourceManager.GetObject("Paste_16x16", resourceCulture)
+                Dim obj As Object = GetPicture("Paste_16x16")
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
@@ -181,7 +198,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property Save_16x16() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = ResourceManager.GetObject("Save_16x16", resourceCulture)
+                Dim obj As Object = GetPicture("Save_16x16")
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property

@@ -7,5 +7,8 @@ Public Enum PictureExplorerDisplayIconType
     MediumIcons = 0
     LargeIcons = 1
     Filmstrip = 2
+    ' Further members that callers use, numbered after the last value in order of first use.
+    Medium = 3
+    Large = 4
 End Enum
 End Namespace

@@ -255,14 +255,14 @@ Namespace Global.GartaNia.Web
 
             ' Destination checks come first and the first failing rule is the reason returned, so
             ' reordering these lines changes the message a user sees.
-            If destination.NodeType = NodeType.File AndAlso CType(destination, File).PACReferenceId > 0 Then Return CanMoveFileResult.CannotMoveToPACItem
-            If destination.NodeType = NodeType.File AndAlso CType(destination, File).Locked Then Return CanMoveFileResult.CannotMoveToLockedFile
+            If destination.NodeType = NodeType.File AndAlso CType(destination, Fundamentals.Model.Nodes.File).PACReferenceId > 0 Then Return CanMoveFileResult.CannotMoveToPACItem
+            If destination.NodeType = NodeType.File AndAlso CType(destination, Fundamentals.Model.Nodes.File).Locked Then Return CanMoveFileResult.CannotMoveToLockedFile
 
             If destination.NodeType = NodeType.FileFolder AndAlso CType(destination, Fundamentals.Model.Nodes.FileFolder).PACReferenceId > 0 Then Return CanMoveFileResult.CannotMoveToPACItem
             If destination.NodeType = NodeType.FileFolder AndAlso CType(destination, Fundamentals.Model.Nodes.FileFolder).ParentFileIsLocked Then Return CanMoveFileResult.ParentFileIsLocked
             If destination.NodeType = NodeType.FileFolder AndAlso CType(destination, Fundamentals.Model.Nodes.FileFolder).FolderType = Fundamentals.Model.FileFolder.FolderTypes.Appointments Then Return CanMoveFileResult.CannotMoveToAgendaFolder
 
-            If destination.NodeType = NodeType.File AndAlso CType(destination, File).IsGeneralArchive Then Return CanMoveFileResult.CannotMoveFileToGeneralArchive
+            If destination.NodeType = NodeType.File AndAlso CType(destination, Fundamentals.Model.Nodes.File).IsGeneralArchive Then Return CanMoveFileResult.CannotMoveFileToGeneralArchive
 
 
             If destination.NodeType = NodeType.FileFolder AndAlso CType(destination, Fundamentals.Model.Nodes.FileFolder).IsParentFileGeneralArchive Then Return CanMoveFileResult.CannotMoveFileToGeneralArchive
@@ -270,7 +270,7 @@ Namespace Global.GartaNia.Web
 
             ' Any nonzero PACReferenceId converts to True here, so the source counts as a
             ' public-access case.
-            If TypeOf source Is File AndAlso CType(source, File).PACReferenceId Then Return CanMoveFileResult.CannotMoveFromPACFile
+            If TypeOf source Is Fundamentals.Model.Nodes.File AndAlso CType(source, Fundamentals.Model.Nodes.File).PACReferenceId Then Return CanMoveFileResult.CannotMoveFromPACFile
 
 
             ' This runs after every destination rule, so a locked or public-access target is
@@ -294,10 +294,10 @@ Namespace Global.GartaNia.Web
             Return False
         End Function
 
-        Public Shared Function CanMoveFile(source As File, provider As Provider, disablePermissionCache As Boolean) As CanMoveFileResult
+        Public Shared Function CanMoveFile(source As Fundamentals.Model.Nodes.File, provider As Provider, disablePermissionCache As Boolean) As CanMoveFileResult
 
             ' A public-access case gives the generic No here rather than CannotMoveFromPACFile.
-            If TypeOf source Is File AndAlso source.PACReferenceId Then Return CanMoveFileResult.No
+            If TypeOf source Is Fundamentals.Model.Nodes.File AndAlso source.PACReferenceId Then Return CanMoveFileResult.No
 
             If Not P.HasPermission(source, PermissionConstants.PermissionNumbers.MoveFileV2, provider, disablePermissionCache) Then Return CanMoveFileResult.NoPermissionToMove
 
@@ -315,7 +315,7 @@ Namespace Global.GartaNia.Web
 
         End Function
 
-        Public Shared Function CanMoveFile(source As File, destination As NodeBase, provider As Provider, disablePermissionCache As Boolean) As CanMoveFileResult
+        Public Shared Function CanMoveFile(source As Fundamentals.Model.Nodes.File, destination As NodeBase, provider As Provider, disablePermissionCache As Boolean) As CanMoveFileResult
             Dim values = CanMoveFileResult.Yes
 
             Dim caseProvider = provider
@@ -332,10 +332,10 @@ Namespace Global.GartaNia.Web
 
             ' Each destination type needs its own create permission. Destination types not listed
             ' here pass with only the move permission on the source.
-            If TypeOf destination Is OU OrElse TypeOf destination Is OUFolder Then
+            If TypeOf destination Is OU OrElse TypeOf destination Is Fundamentals.Model.Nodes.OUFolder Then
                 If Not P.HasPermission(destination, PermissionConstants.PermissionNumbers.CreateFileInOUFolder, provider:=caseProvider,
                                        disablePermissionCache) Then Return CanMoveFileResult.NoPermissionToCreateFileInTarget
-            ElseIf TypeOf destination Is File Then
+            ElseIf TypeOf destination Is Fundamentals.Model.Nodes.File Then
                 If Not P.HasPermission(destination, PermissionConstants.PermissionNumbers.CreateFileIncasefile, provider:=caseProvider,
                                        disablePermissionCache) Then Return CanMoveFileResult.NoPermissionToCreateFileInTarget
             ElseIf TypeOf destination Is Fundamentals.Model.Nodes.FileFolder Then
@@ -363,9 +363,9 @@ Namespace Global.GartaNia.Web
             Return CanMoveFileResult.Yes
         End Function
 
-        Public Shared Function CanMoveFileShortCut(source As File) As CanMoveFileResult
+        Public Shared Function CanMoveFileShortCut(source As Fundamentals.Model.Nodes.File) As CanMoveFileResult
 
-            If TypeOf source Is File AndAlso source.PACReferenceId Then Return CanMoveFileResult.No
+            If TypeOf source Is Fundamentals.Model.Nodes.File AndAlso source.PACReferenceId Then Return CanMoveFileResult.No
 
             Return CanMoveFileResult.Yes
 
@@ -392,7 +392,7 @@ Namespace Global.GartaNia.Web
 
             ' The allowed-type test comes after the permission checks, so on an unsupported
             ' destination a missing permission is what gets reported.
-            If Not ((TypeOf destination Is OU) OrElse (TypeOf destination Is OUFolder) OrElse (TypeOf destination Is File) OrElse (TypeOf destination Is Fundamentals.Model.Nodes.FileFolder)) Then Return CanMoveFileResult.No
+            If Not ((TypeOf destination Is OU) OrElse (TypeOf destination Is Fundamentals.Model.Nodes.OUFolder) OrElse (TypeOf destination Is Fundamentals.Model.Nodes.File) OrElse (TypeOf destination Is Fundamentals.Model.Nodes.FileFolder)) Then Return CanMoveFileResult.No
 
             Return CanMoveFileResult.Yes
         End Function

@@ -1,7 +1,7 @@
 Namespace UITypeEditors.ActivityDesigner
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class CreateAttachmentWithContentActivity
-    Inherits GartaNia.SharedControls.AtomicActivityPropertiesBaseForm
+    Inherits GartaNia.SharedControls.UITypeEditors.ActivityDesigner.AtomicActivityPropertiesBaseForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _

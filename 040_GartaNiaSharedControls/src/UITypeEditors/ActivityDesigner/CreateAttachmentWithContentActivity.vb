@@ -23,7 +23,7 @@ Public Class CreateAttachmentWithContentActivity
     ''' <summary>
     ''' Must be set before the form loads, because Load reads it and FormClosed writes it.
     ''' </summary>
-    Public Property Data() As Workflow.ActivitiesV1.CreateAttachmentWithContentActivityData
+    Public Property Data() As GartaNia.Workflow.ActivitiesV1.CreateAttachmentWithContentActivityData
 
 #End Region
 
@@ -96,7 +96,7 @@ Public Class CreateAttachmentWithContentActivity
 
         ' Only type and identifier come from the selector; the last two arguments are always
         ' Nothing.
-        Data.AttachmentPublisher = New Workflow.ActivitiesV1.UITypeEditors.Common.PublisherInformation(PublisherSelector.PublisherType, PublisherSelector.PublisherIdentifier, Nothing, Nothing)
+        Data.AttachmentPublisher = New GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.PublisherInformation(PublisherSelector.PublisherType, PublisherSelector.PublisherIdentifier, Nothing, Nothing)
     End Sub
 
     Private Sub LoadFieldsFromActivity()
@@ -115,7 +115,7 @@ Public Class CreateAttachmentWithContentActivity
     Private Sub FillControls()
         AttachmentContentEditor.Multiline = True
 
-        Dim list = AttachmentType.LoadAll(MyApplication.Provider)
+        Dim list = AttachmentType.LoadAll(My.Application.Provider)
         Dim myItems As New List(Of DevComponents.Editors.ComboItem)
         For Each attType As AttachmentType In list
             ' Each entry shows the MimeSubType text of one loaded attachment type.

@@ -57,7 +57,7 @@ Public Class CreateDepartmentForm
     ''' <summary>
     ''' Must be set before the form is shown, since Load reads it.
     ''' </summary>
-    Public Property Data As Workflow.ActivitiesV1.CreateDepartmentData
+    Public Property Data As GartaNia.Workflow.ActivitiesV1.CreateDepartmentData
 #End Region
 
 #Region "Form Events"

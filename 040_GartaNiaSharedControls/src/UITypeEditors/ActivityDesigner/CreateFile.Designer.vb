@@ -1,7 +1,7 @@
 Namespace UITypeEditors.ActivityDesigner
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class CreateFile
-    Inherits Common.AtomicActivityPropertiesBaseForm
+    Inherits AtomicActivityPropertiesBaseForm
 
     'Form overrides dispose to clean up the component list.
     <System.Diagnostics.DebuggerNonUserCode()> _
@@ -36,12 +36,12 @@ Partial Class CreateFile
         Me.RelativeCheckBoxX = New DevComponents.DotNetBar.Controls.CheckBoxX()
         Me.UseRelativePathLabelX = New DevComponents.DotNetBar.LabelX()
         Me.FileLocationSelectorPanel = New DevComponents.DotNetBar.PanelEx()
-        Me.FileLocationSelector = New GartaNia.SharedControls.UITypeEditors.ActivityDesigner.WorkflowItemLocationSelector()
+        Me.FileLocationSelector = New GartaNia.SharedControls.WorkflowItemLocationSelector()
         Me.FileNameTextEditor = New GartaNia.SharedControls.UserInterface.TaggedTextEditor()
         Me.FileDescriptionTextEditor = New GartaNia.SharedControls.UserInterface.TaggedTextEditor()
         Me.SendEmailLabel = New DevComponents.DotNetBar.LabelX()
         Me.SendNotificationCheckBox = New DevComponents.DotNetBar.Controls.CheckBoxX()
-        Me.RelativePath = New GartaNia.SharedControls.UITypeEditors.ActivityDesigner.RelativePath()
+        Me.RelativePath = New GartaNia.SharedControls.RelativePath()
         Me.TabControl1 = New DevComponents.DotNetBar.TabControl()
         Me.TabControlPanel1 = New DevComponents.DotNetBar.TabControlPanel()
         Me.GeneralTabItem = New DevComponents.DotNetBar.TabItem(Me.components)
@@ -473,7 +473,7 @@ Partial Class CreateFile
     Friend WithEvents FileNameTextEditor As UserInterface.TaggedTextEditor
     Friend WithEvents FileDescriptionTextEditor As UserInterface.TaggedTextEditor
     Friend WithEvents BindingSource1 As System.Windows.Forms.BindingSource
-    Friend WithEvents RelativePath As UITypeEditors.ActivityDesigner.RelativePath
+    Friend WithEvents RelativePath As SharedControls.RelativePath
     Private WithEvents ActivityLogGroupPanel As DevComponents.DotNetBar.Controls.GroupPanel
     Private WithEvents OkButtonX As DevComponents.DotNetBar.ButtonX
     Private WithEvents CancelButtonX As DevComponents.DotNetBar.ButtonX

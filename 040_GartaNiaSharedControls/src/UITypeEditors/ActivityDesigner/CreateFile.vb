@@ -263,9 +263,9 @@ Public Class CreateFile
 
     Private Sub FillControls()
         ' FileType.Create puts a new entry ahead of the stored types.
-        Dim oldTypes = New GartaNiaObjectList(Of FileType)()
-        oldTypes.Add(FileType.Create(MyApplication.Provider))
-        oldTypes.AddRange(FileType.LoadAll(MyApplication.Provider))
+        Dim oldTypes = New GartaNiaObjectList(Of Fundamentals.Model.FileType)()
+        oldTypes.Add(Fundamentals.Model.FileType.Create(MyApplication.Provider))
+        oldTypes.AddRange(Fundamentals.Model.FileType.LoadAll(MyApplication.Provider))
         FileTypeComboBox.DataSource = oldTypes
         FileTypeComboBox.SelectedValue = 0
     End Sub

@@ -25,7 +25,7 @@ Partial Class CreateTaskForUser
     Private Sub InitializeComponent()
         Me.components = New System.ComponentModel.Container()
         Me.UserListTabControlPanel = New DevComponents.DotNetBar.TabControlPanel()
-        Me.UserListPublisherListEditor = New GartaNia.SharedControls.UITypeEditors.ActivityDesigner.PublisherListEditor()
+        Me.UserListPublisherListEditor = New GartaNia.SharedControls.PublisherListEditor()
         Me.UserListTabItem = New DevComponents.DotNetBar.TabItem(Me.components)
         Me.RecipientsTabControl = New DevComponents.DotNetBar.TabControl()
         Me.TaskTypeLabelX = New DevComponents.DotNetBar.LabelX()

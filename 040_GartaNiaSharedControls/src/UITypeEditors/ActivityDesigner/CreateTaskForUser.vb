@@ -50,11 +50,11 @@ Public Class CreateTaskForUser
         End Set
     End Property
     <Xml.Serialization.XmlIgnore, Browsable(False), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)>
-    Public Property PublisherList As Workflow.ActivitiesV1.UITypeEditors.Common.PublisherInformationList
+    Public Property PublisherList As GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.PublisherInformationList
         Get
             Return UserListPublisherListEditor.PublisherList
         End Get
-        Set(value As Workflow.ActivitiesV1.UITypeEditors.Common.PublisherInformationList)
+        Set(value As GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.PublisherInformationList)
             UserListPublisherListEditor.PublisherList = value
             ' Sending e-mail is possible only with at least one recipient. Nothing and an empty
             ' list both disable the box. The DataChanged handler applies the same rule, and the
@@ -150,7 +150,7 @@ Public Class CreateTaskForUser
         End Set
     End Property
     <Xml.Serialization.XmlIgnore, Browsable(False), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)>
-    Public Property StartDate As Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate
+    Public Property StartDate As GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate
         Get
             Return _StartDate
         End Get
@@ -165,9 +165,9 @@ Public Class CreateTaskForUser
             End If
         End Set
     End Property
-    Dim _StartDate As Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate
+    Dim _StartDate As GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate
     <Xml.Serialization.XmlIgnore, Browsable(False), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)>
-    Public Property DueDate As Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate
+    Public Property DueDate As GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate
         Get
             Return _DueDate
         End Get
@@ -180,7 +180,7 @@ Public Class CreateTaskForUser
             End If
         End Set
     End Property
-    Dim _DueDate As Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate
+    Dim _DueDate As GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate
 
 
     Private Sub SendEmailBaseActivityForm_Load(sender As Object, e As EventArgs) Handles Me.Load
@@ -207,7 +207,7 @@ Public Class CreateTaskForUser
 
         ' On cancel the date stays as it was and no revalidation happens.
         If selectForm.ShowDialog() = DialogResult.OK Then
-            StartDate = New Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate(selectForm.DateType, selectForm.DateValue)
+            StartDate = New GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate(selectForm.DateType, selectForm.DateValue)
             ValidateAll(False)
         End If
     End Sub
@@ -222,7 +222,7 @@ Public Class CreateTaskForUser
 
         ' On cancel the due date stays as it was.
         If selectForm.ShowDialog() = DialogResult.OK Then
-            DueDate = New Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate(selectForm.DateType, selectForm.DateValue)
+            DueDate = New GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate(selectForm.DateType, selectForm.DateValue)
             ValidateAll(False)
         End If
     End Sub

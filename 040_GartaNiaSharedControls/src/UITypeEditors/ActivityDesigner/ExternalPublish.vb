@@ -89,10 +89,10 @@ Public Class ExternalPublish
     ''' </summary>
     Private Sub FillControls()
         Dim externalPublishSiteList = New List(Of Fundamentals.Model.ExternalPublish.ExternalPublishSite)
-        externalPublishSiteList.Add(Fundamentals.Model.ExternalPublish.ExternalPublishSite.Create(Common.MyApplication.Provider))
+        externalPublishSiteList.Add(Fundamentals.Model.ExternalPublish.ExternalPublishSite.Create(Client.Common.MyApplication.Provider))
         ' The unsaved entry gets the dialog's site type so the RemoveAll below keeps it.
         externalPublishSiteList(0).Type = Data.ExternalPublishSiteType
-        externalPublishSiteList.AddRange(Fundamentals.Model.ExternalPublish.ExternalPublishSite.LoadAll(Common.MyApplication.Provider, False, True, True))
+        externalPublishSiteList.AddRange(Fundamentals.Model.ExternalPublish.ExternalPublishSite.LoadAll(Client.Common.MyApplication.Provider, False, True, True))
         externalPublishSiteList.RemoveAll(Function(s As Fundamentals.Model.ExternalPublish.ExternalPublishSite) s.Type <> Data.ExternalPublishSiteType)
         externalPublishSiteList.Sort(Function(s1 As Fundamentals.Model.ExternalPublish.ExternalPublishSite, s2 As Fundamentals.Model.ExternalPublish.ExternalPublishSite) String.Compare(s1.Name, s2.Name, True))
 
@@ -248,12 +248,12 @@ Public Class ExternalPublish
         Else
             If Not Fundamentals.Model.ExternalPublish.ExternalPublishSite.ValidateTargetSiteUrl(TargetSiteUrlTextBox.Text, Fundamentals.Model.ExternalPublish.ExternalPublishSiteType.GartaNia) Then
                 Dim parentForm As Form = ControlsHelper.GetParentForm(Me)
-                Common.MyApplication.MsgBox(Fundamentals.Label.GetLabel("@ExternalPublish_ValidSiteMustBeSpecified"), MsgBoxStyle.Exclamation, Fundamentals.Label.GetLabel("@general_gartania"), parentForm, "")
+                Client.Common.MyApplication.MsgBox(Fundamentals.Label.GetLabel("@ExternalPublish_ValidSiteMustBeSpecified"), MsgBoxStyle.Exclamation, Fundamentals.Label.GetLabel("@general_gartania"), parentForm, "")
                 Return Nothing
             End If
 
 
-            Dim newSite As Fundamentals.Model.ExternalPublish.ExternalPublishSite = Fundamentals.Model.ExternalPublish.ExternalPublishSite.Create(Common.MyApplication.Provider)
+            Dim newSite As Fundamentals.Model.ExternalPublish.ExternalPublishSite = Fundamentals.Model.ExternalPublish.ExternalPublishSite.Create(Client.Common.MyApplication.Provider)
             newSite.Type = Data.ExternalPublishSiteType
             newSite.TargetSiteUrl = TargetSiteUrlTextBox.Text
             newSite.UserName = UserNameTextBox.Text

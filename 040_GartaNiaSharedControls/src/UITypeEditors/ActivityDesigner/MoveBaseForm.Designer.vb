@@ -28,7 +28,7 @@ Partial Class MoveBaseForm
         Me.TableLayoutPanel1 = New System.Windows.Forms.TableLayoutPanel()
         Me.SelectLocationLabelX = New DevComponents.DotNetBar.LabelX()
         Me.LabelX1 = New DevComponents.DotNetBar.LabelX()
-        Me.RelativePath = New GartaNia.SharedControls.UITypeEditors.ActivityDesigner.RelativePath()
+        Me.RelativePath = New GartaNia.SharedControls.RelativePath()
         Me.TableLayoutPanel1.SuspendLayout()
         Me.SuspendLayout()
         '
@@ -146,6 +146,6 @@ Partial Class MoveBaseForm
     Private components As System.ComponentModel.IContainer
     Friend WithEvents RelativeCheckBoxX As DevComponents.DotNetBar.Controls.CheckBoxX
     Friend WithEvents LabelX1 As DevComponents.DotNetBar.LabelX
-    Friend WithEvents RelativePath As ActivityDesigner.RelativePath
+    Friend WithEvents RelativePath As SharedControls.RelativePath
 End Class
 End Namespace

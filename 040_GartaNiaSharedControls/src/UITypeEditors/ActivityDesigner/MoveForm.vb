@@ -17,7 +17,7 @@ Public Class MoveBaseForm
         InitializeComponent()
     End Sub
 
-    Sub New(ByVal workflowVersion As Workflow.WorkflowVersion)
+    Sub New(ByVal workflowVersion As Fundamentals.Model.Workflow.WorkflowVersion)
         MyBase.New(workflowVersion)
         'This call is required by the Windows Form Designer.
         InitializeComponent()
@@ -54,11 +54,11 @@ Public Class MoveBaseForm
         End Set
     End Property
 
-    Public Property PathItemList() As Workflow.ActivitiesV1.UITypeEditors.Common.PathItemList
+    Public Property PathItemList() As GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.PathItemList
         Get
             Return RelativePath.PathItemList
         End Get
-        Set(ByVal value As Workflow.ActivitiesV1.UITypeEditors.Common.PathItemList)
+        Set(ByVal value As GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.PathItemList)
             RelativePath.PathItemList = value
         End Set
     End Property
@@ -83,7 +83,7 @@ Public Class MoveBaseForm
 
     Protected ReadOnly Property SelectTreeNodeErrorText() As String
         Get
-            Return GetLabel("@Workflow_DestinationItemMustBeSet")
+            Return Label.GetLabel("@Workflow_DestinationItemMustBeSet")
         End Get
     End Property
 
@@ -94,7 +94,7 @@ Public Class MoveBaseForm
     Protected Overrides Sub FillLabels()
         MyBase.FillLabels()
 
-        Me.SelectLocationLabelX.Text = GetLabel("@Workflow_SelectDocumentLocation")
+        Me.SelectLocationLabelX.Text = Label.GetLabel("@Workflow_SelectDocumentLocation")
     End Sub
 
     Protected Overrides Function IsDerivedValid() As Boolean
@@ -105,13 +105,13 @@ Public Class MoveBaseForm
             ' A relative path needs at least one level up or one path item; 0 levels with an empty
             ' list would point at the current item itself.
             If Me.LevelsUpCount = 0 AndAlso Me.PathItemList.Count = 0 Then
-                Me.ErrorProvider.SetError(Me.RelativeCheckBoxX, GetLabel("@General_RelativeLocationRequired"))
+                Me.ErrorProvider.SetError(Me.RelativeCheckBoxX, Label.GetLabel("@General_RelativeLocationRequired"))
                 result = False
             End If
         Else
             If Me.SelectedNode Is Nothing Then
                 ErrorProvider.SetIconAlignment(Me.AbsolutePathTextBoxX, ErrorIconAlignment.MiddleLeft)
-                Me.ErrorProvider.SetError(Me.AbsolutePathTextBoxX, GetLabel("@General_AbsolutePathRequired"))
+                Me.ErrorProvider.SetError(Me.AbsolutePathTextBoxX, Label.GetLabel("@General_AbsolutePathRequired"))
                 result = False
             End If
         End If
@@ -123,14 +123,14 @@ Public Class MoveBaseForm
 #Region " Events "
 
     Private Sub MoveDocument_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        RelativePath.GoUpLabelX.Text = GetLabel("@Workflow_GoUpXLevelsBeforeMove")
+        RelativePath.GoUpLabelX.Text = Label.GetLabel("@Workflow_GoUpXLevelsBeforeMove")
         ' Keeps validation and data setup out of the designer, where no workflow version is
         ' loaded.
         If Not DesignMode Then
             ValidateAll(False)
             'Set to default value in case they are not in designer
             If Me.PathItemList Is Nothing Then
-                Me.PathItemList = New Workflow.ActivitiesV1.UITypeEditors.Common.PathItemList
+                Me.PathItemList = New GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.PathItemList
             End If
 
             If Me.SelectedNode IsNot Nothing Then
@@ -242,7 +242,7 @@ Public Class MoveDocument
     Inherits MoveBaseForm
 #Region " Constructors "
 
-    Sub New(ByVal workflowVersion As Workflow.WorkflowVersion)
+    Sub New(ByVal workflowVersion As Fundamentals.Model.Workflow.WorkflowVersion)
         MyBase.New(workflowVersion)
     End Sub
 #End Region
@@ -250,7 +250,7 @@ Public Class MoveDocument
 #Region " Functions "
     Protected Overrides Sub FillLabels()
         MyBase.FillLabels()
-        Me.Text = GetLabel("@General_MoveDocumentActivity")
+        Me.Text = Label.GetLabel("@General_MoveDocumentActivity")
     End Sub
 #End Region
 
@@ -270,7 +270,7 @@ Public Class MoveFile
     Inherits MoveBaseForm
 #Region " Constructors "
 
-    Sub New(ByVal workflowVersion As Workflow.WorkflowVersion)
+    Sub New(ByVal workflowVersion As Fundamentals.Model.Workflow.WorkflowVersion)
         MyBase.New(workflowVersion)
     End Sub
 #End Region
@@ -278,9 +278,9 @@ Public Class MoveFile
 #Region " Functions "
     Protected Overrides Sub FillLabels()
         MyBase.FillLabels()
-        Me.Text = GetLabel("@Workflow_MoveFileActivity")
+        Me.Text = Label.GetLabel("@Workflow_MoveFileActivity")
         ' Replaces the document wording set by the base FillLabels.
-        Me.SelectLocationLabelX.Text = GetLabel("@Workflow_SelectFileLocation")
+        Me.SelectLocationLabelX.Text = Label.GetLabel("@Workflow_SelectFileLocation")
     End Sub
 #End Region
 
@@ -299,7 +299,7 @@ End Class
 Public Class MoveForm
     Inherits SelectTreeBased
 #Region " Constructors "
-    Sub New(ByVal workflowVersion As Workflow.WorkflowVersion)
+    Sub New(ByVal workflowVersion As Fundamentals.Model.Workflow.WorkflowVersion)
         MyBase.New(workflowVersion)
     End Sub
 #End Region
@@ -333,14 +333,14 @@ Public Class MoveForm
 
     Protected Overrides ReadOnly Property SelectTreeNodeErrorText As String
         Get
-            Return GetLabel("@Workflow_DestinationItemMustBeSet")
+            Return Label.GetLabel("@Workflow_DestinationItemMustBeSet")
         End Get
     End Property
 
     Protected Overrides Sub FillLabels()
         MyBase.FillLabels()
-        Me.FormCaption = GetLabel("@Workflow_MoveFormActivity")
-        Me.LabelCaption = GetLabel("@Workflow_SelectFormLocation")
+        Me.FormCaption = Label.GetLabel("@Workflow_MoveFormActivity")
+        Me.LabelCaption = Label.GetLabel("@Workflow_SelectFormLocation")
     End Sub
 
 #End Region
@@ -358,7 +358,7 @@ End Class
 Public Class SelectTreeBased
     Inherits TreeSelectionActivityBaseForm
 
-    Sub New(ByVal workflowVersion As Workflow.WorkflowVersion)
+    Sub New(ByVal workflowVersion As Fundamentals.Model.Workflow.WorkflowVersion)
         MyBase.New(workflowVersion)
     End Sub
 
@@ -417,7 +417,7 @@ Public Class SelectTreeBased
             result = False
         Else
             If Not CanSelectNode(Me.SelectedNodeBase) Then
-                Me.ErrorProvider.SetError(Me.TreeControlPanel, GetLabel("@General_SelectedNodeTypeUnvalid"))
+                Me.ErrorProvider.SetError(Me.TreeControlPanel, Label.GetLabel("@General_SelectedNodeTypeUnvalid"))
                 result = False
             End If
         End If

@@ -78,9 +78,9 @@ Public Class PublishDocument
         Return result
     End Function
 
-    Public ReadOnly Property PublisherInformation As Workflow.ActivitiesV1.UITypeEditors.Common.PublisherInformation
+    Public ReadOnly Property PublisherInformation As GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.PublisherInformation
         Get
-            Return New Workflow.ActivitiesV1.UITypeEditors.Common.PublisherInformation(PublisherType, PublisherIdentifier, Nothing, PublisherCultureString)
+            Return New GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.PublisherInformation(PublisherType, PublisherIdentifier, Nothing, PublisherCultureString)
         End Get
     End Property
     Public ReadOnly Property PublisherType As PublisherType

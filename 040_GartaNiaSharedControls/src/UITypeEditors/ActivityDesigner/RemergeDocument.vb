@@ -81,7 +81,7 @@ Public Class RemergeDocument
 
         Data.ActivityLogEntries() = Me.LogEntryDefinitionsEditor.GetValues()
 
-        Data.DocumentPublisher = New Workflow.ActivitiesV1.UITypeEditors.Common.PublisherInformation(Me.PublisherSelector.PublisherType, Me.PublisherSelector.PublisherIdentifier, Nothing, Nothing)
+        Data.DocumentPublisher = New GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.PublisherInformation(Me.PublisherSelector.PublisherType, Me.PublisherSelector.PublisherIdentifier, Nothing, Nothing)
 
 
     End Sub

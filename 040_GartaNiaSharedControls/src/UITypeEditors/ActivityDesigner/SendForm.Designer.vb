@@ -38,10 +38,10 @@ Partial Class SendForm
         Me.TaskTypeComboBoxEx = New GartaNia.Client.UI.Controls.ComboBox()
         Me.TaskListComboBoxEx = New GartaNia.Client.UI.Controls.ComboBox()
         Me.DueDateComboBoxEx = New GartaNia.Client.UI.Controls.ComboBox()
-        Me.TaskRecepientsControl = New GartaNia.SharedControls.UITypeEditors.ActivityDesigner.PublisherListEditor()
+        Me.TaskRecepientsControl = New GartaNia.SharedControls.PublisherListEditor()
         Me.FormPropertiesTabItem = New DevComponents.DotNetBar.TabItem(Me.components)
         Me.TabControlPanel2 = New DevComponents.DotNetBar.TabControlPanel()
-        Me.EmailNotificationListEditor = New GartaNia.SharedControls.UITypeEditors.ActivityDesigner.EmailNotificationListEditor()
+        Me.EmailNotificationListEditor = New GartaNia.SharedControls.EmailNotificationListEditor()
         Me.EmailNotificationTabItem = New DevComponents.DotNetBar.TabItem(Me.components)
         CType(Me.MainTabControl, System.ComponentModel.ISupportInitialize).BeginInit()
         Me.MainTabControl.SuspendLayout()
@@ -350,9 +350,9 @@ Partial Class SendForm
     Friend WithEvents TaskTypeComboBoxEx As Client.UI.Controls.ComboBox
     Friend WithEvents TaskListComboBoxEx As Client.UI.Controls.ComboBox
     Friend WithEvents DueDateComboBoxEx As Client.UI.Controls.ComboBox
-    Friend WithEvents TaskRecepientsControl As SharedControls.UITypeEditors.ActivityDesigner.PublisherListEditor
+    Friend WithEvents TaskRecepientsControl As SharedControls.PublisherListEditor
     Friend WithEvents SubjectTextBoxX As SharedControls.UserInterface.TaggedTextEditor
-    Friend WithEvents EmailNotificationListEditor As SharedControls.UITypeEditors.ActivityDesigner.EmailNotificationListEditor
+    Friend WithEvents EmailNotificationListEditor As SharedControls.EmailNotificationListEditor
     Friend WithEvents PanelEx1 As DevComponents.DotNetBar.PanelEx
 End Class
 End Namespace

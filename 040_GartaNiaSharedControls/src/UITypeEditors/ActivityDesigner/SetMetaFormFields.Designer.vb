@@ -23,7 +23,7 @@ Partial Class SetMetaFormFields
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Me.SetMetaFormFieldListEditor = New GartaNia.SharedControls.UITypeEditors.ActivityDesigner.SetMetaFormFieldListEditor
+        Me.SetMetaFormFieldListEditor = New GartaNia.SharedControls.SetMetaFormFieldListEditor
         Me.SuspendLayout()
         '
         'SetMetaFormFieldListEditor
@@ -50,7 +50,7 @@ Partial Class SetMetaFormFields
         Me.ResumeLayout(False)
 
     End Sub
-    Friend WithEvents SetMetaFormFieldListEditor As GartaNia.SharedControls.UITypeEditors.ActivityDesigner.SetMetaFormFieldListEditor
+    Friend WithEvents SetMetaFormFieldListEditor As GartaNia.SharedControls.SetMetaFormFieldListEditor
 
 End Class
 End Namespace

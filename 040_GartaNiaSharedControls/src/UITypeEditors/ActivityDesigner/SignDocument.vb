@@ -65,10 +65,10 @@ Public Class SignDocument
             ' case-insensitive. If no label matches, the last stored value, possibly -1, is
             ' returned unchanged.
             If CStr(SigningTypeComboBoxEx.SelectedItem) = ElectronicLabel Then
-                Me._SigningType = SigningType.ElectronicSignature
+                Me._SigningType = SigningType.Electronic
             End If
             If CStr(SigningTypeComboBoxEx.SelectedItem) = NemIdLabel Then
-                Me._SigningType = SigningType.NemId
+                Me._SigningType = SigningType.MitID
             End If
             If CStr(SigningTypeComboBoxEx.SelectedItem) = BankIdLabel Then
                 Me._SigningType = SigningType.BankId
@@ -155,13 +155,13 @@ Public Class SignDocument
         ' allowed still shows and stays selected. The items are added in a fixed order, and each
         ' Id holds its item's index. For example, if only NemId and BankId are listed, NemIdId is
         ' 0 and BankIdId is 1.
-        If allowedSigningTypes.Contains(SigningEnums.SigningType.ElectronicSignature) OrElse SigningType = SigningEnums.SigningType.ElectronicSignature Then
+        If allowedSigningTypes.Contains(SigningEnums.SigningType.Electronic) OrElse SigningType = SigningEnums.SigningType.Electronic Then
             SigningTypeComboBoxEx.Items.Add(ElectronicLabel)
             ElectronicId = IndexCounter
             IndexCounter += 1
 
         End If
-        If allowedSigningTypes.Contains(SigningEnums.SigningType.NemId) OrElse SigningType = SigningEnums.SigningType.NemId Then
+        If allowedSigningTypes.Contains(SigningEnums.SigningType.MitID) OrElse SigningType = SigningEnums.SigningType.MitID Then
             SigningTypeComboBoxEx.Items.Add(NemIdLabel)
             NemIdId = IndexCounter
             IndexCounter += 1
@@ -175,10 +175,10 @@ Public Class SignDocument
 
         ' Nothing is selected yet, so the getter returns the stored type. That type is always
         ' listed, so its Id is a valid index.
-        If SigningType = SigningEnums.SigningType.ElectronicSignature AndAlso SigningTypeComboBoxEx.Items.Count > 0 Then
+        If SigningType = SigningEnums.SigningType.Electronic AndAlso SigningTypeComboBoxEx.Items.Count > 0 Then
             SigningTypeComboBoxEx.SelectedIndex = ElectronicId
         End If
-        If SigningType = SigningEnums.SigningType.NemId AndAlso SigningTypeComboBoxEx.Items.Count > 0 Then
+        If SigningType = SigningEnums.SigningType.MitID AndAlso SigningTypeComboBoxEx.Items.Count > 0 Then
             SigningTypeComboBoxEx.SelectedIndex = NemIdId
         End If
         If SigningType = SigningEnums.SigningType.BankId AndAlso SigningTypeComboBoxEx.Items.Count > 0 Then

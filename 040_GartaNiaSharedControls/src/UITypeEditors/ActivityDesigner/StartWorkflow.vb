@@ -7,7 +7,7 @@ Public Class StartWorkflow
     Inherits AtomicActivityPropertiesBaseForm
 
     Private _SuspendChangeWorkflowId As Boolean = False
-    Public Sub New(ByVal version As WorkflowVersion)
+    Public Sub New(ByVal version As Fundamentals.Model.Workflow.WorkflowVersion)
         MyBase.New(version)
 
         ' This call is required by the designer.

@@ -235,7 +235,7 @@ Public Class SendEmailBaseForm
             Me.PDFLocationSelector.ObjectToLocate = TableId.Folder
             Me.PDFLocationSelector.WorkflowBaseTableId = TableId
             '--  fill the documentType comboBox
-            Dim documentTypeList As GartaNiaObjectList(Of DocumentType) = DocumentType.LoadAll(GartaNia.Client.Common.MyApplication.Provider)
+            Dim documentTypeList As GartaNiaObjectList(Of Fundamentals.Model.DocumentType) = Fundamentals.Model.DocumentType.LoadAll(GartaNia.Client.Common.MyApplication.Provider)
             Me.CopyPDFDocumentTypeComboBoxEx.DataSource = documentTypeList
             ' PDFData must be assigned before the form loads, because every line below
             ' dereferences it. The value is matched against documentTypeId, the combo's

@@ -23,7 +23,7 @@ Public Class PublisherSelector
 
         Sub New(ByVal publisherType As [PublisherType])
             ' The combo sorts by this label text, not by enum value.
-            MyBase.New(publisherType, EnumValueToLabel.EnumValueToString(publisherType))
+            MyBase.New(publisherType, Common.EnumValueToLabel.EnumValueToString(publisherType))
         End Sub
     End Class
 

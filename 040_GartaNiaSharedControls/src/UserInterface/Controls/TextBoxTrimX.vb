@@ -60,7 +60,7 @@ Namespace UserInterface.Controls
          ErrorProvider.SetError(ErrorProviderControl, value)
       End Sub
 
-      <ComponentModel.Browsable(True), ComponentModel.DefaultValue(False)> _
+      <System.ComponentModel.Browsable(True), System.ComponentModel.DefaultValue(False)> _
       Public Property IsMandatory() As Boolean Implements IErrorProvider.IsMandatory
          Get
             Return _IsMandatory
@@ -69,7 +69,7 @@ Namespace UserInterface.Controls
             _IsMandatory = value
          End Set
       End Property
-      <ComponentModel.Browsable(True)> _
+      <System.ComponentModel.Browsable(True)> _
       Public Property UserFriendlyName() As String Implements IErrorProvider.UserFriendlyName
          Get
             Return _UserFriendlyName

@@ -16,5 +16,7 @@ Namespace Fundamentals.Model.License
     LoadButNotShowIfExistsLic = 5
     IfExistsOnlyLoadOtherwiseLoadAndShow = 6
     LoadButNotShowIndependOnLic = 4
+    ' Further members that callers use, numbered after the last value in order of first use.
+    All = LoadAndShowIfExistsLic Or IfExistsOnlyLoadOtherwiseLoadAndShow
   End Enum
 End Namespace

@@ -13,6 +13,10 @@ Namespace Fundamentals.Model.License
     Result_SuccessUpdated = -20
     ResultCompare_FirstLess = -1
     ResultCompare_BothEqual = 0
+    ' Further members that callers use, numbered after the last value in order of first use.
+    VersionUpdated = 1
+    InstallationDateExpired = 2
+    NoUpdateNeeded = 3
   End Enum
 
 End Namespace

@@ -7,5 +7,11 @@ Namespace Fundamentals.Model.MicrosoftOfficeProperty
         Contacts
         Users
         Groups
+        ' Further members that callers use, numbered after the last value in order of first use.
+        None = 4
+        Accounts = 5
+        Appointments = 6
+        Cases = 7
+        Local = 8
     End Enum
 End Namespace

@@ -6,5 +6,8 @@ Namespace Fundamentals.Model.MicrosoftOfficeProperty
 	Public Enum PropertyType
 		Standard
 		Custom
+		' Further members that callers use, numbered after the last value in order of first use.
+		CustomProperty = 2
+		StandardProperty = 3
 	End Enum
 End Namespace

@@ -2,7 +2,9 @@ Namespace Fundamentals.Model.SearchFilter
 
 	<Obsolete("Use Model.CustomTimePeriod. This Enum is only for backward compatibility")>
 	Public Enum DateConstants
+		_Default = -1 ' another name of Unknown
 		Unknown = -1
+		None = -1 ' another name of Unknown
 		''' <summary>
 		''' The default value is Today, not Unknown; following members count 1 to 16.
 		''' </summary>
@@ -24,8 +26,6 @@ Namespace Fundamentals.Model.SearchFilter
 		Last365Days
 		Next365Days
 		' Further members that callers use, numbered after the last value in order of first use.
-		None = Unknown
-		_Default = Unknown
 	End Enum
 
 End Namespace

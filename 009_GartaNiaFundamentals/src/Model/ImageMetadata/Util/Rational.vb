@@ -36,7 +36,7 @@ Namespace Model.ImageMetadata.Util
             ' even by default. For example, 1/3 gives 0.33.
             ToDouble = 0.0
             If _Denom <> 0 Then
-                Return Math.Round(Convert.ToDouble(_Num) / Convert.ToDouble(_Denom), 2)
+                Return Math.Round(System.Convert.ToDouble(_Num) / System.Convert.ToDouble(_Denom), 2)
             End If
         End Function
         ''' <summary>

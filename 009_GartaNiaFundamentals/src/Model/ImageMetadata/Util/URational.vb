@@ -27,7 +27,7 @@ Namespace Model.ImageMetadata.Util
             ToDouble = 0.0
             ' A zero denominator gives 0.0. For example, 72/1 gives 72 and 1/3 gives 0.33.
             If _denom <> 0 Then
-                Return Math.Round(Convert.ToDouble(_num) / Convert.ToDouble(_denom), 2)
+                Return Math.Round(System.Convert.ToDouble(_num) / System.Convert.ToDouble(_denom), 2)
             End If
         End Function
 

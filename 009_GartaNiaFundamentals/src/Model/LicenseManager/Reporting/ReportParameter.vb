@@ -26,6 +26,22 @@ Namespace Model.LicenseManager.Reporting
     ''' Passes Nothing as the provider. The property assignments below must keep their order,
     ''' because GetReportParameterType reads both ParameterName and ParameterXmlNode.
     ''' </summary>
+    ''' <summary>
+    ''' For the typed parameter subclasses; the provider stays Nothing.
+    ''' </summary>
+    Public Sub New()
+      MyBase.New(Nothing)
+    End Sub
+
+    ''' <summary>
+    ''' For the typed parameter subclasses: a parameter with the given name, shown under that name.
+    ''' </summary>
+    Public Sub New(reportParameterName As String)
+      MyBase.New(Nothing)
+      ParameterName = reportParameterName
+      ParameterText = reportParameterName
+    End Sub
+
     Public Sub New(reportParameterXmlNode As System.Xml.XmlNode)
       MyBase.new(Nothing)
 
@@ -86,6 +102,29 @@ Namespace Model.LicenseManager.Reporting
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Property ParameterType As ReportParameterType
+    ''' <summary>
+    ''' The parameter type as the typed parameter subclasses override it; backed by ParameterType.
+    ''' </summary>
+    Public Overridable Property ReportParameterType As ReportParameterType
+      Get
+        Return ParameterType
+      End Get
+      Set(value As ReportParameterType)
+        ParameterType = value
+      End Set
+    End Property
+    ''' <summary>
+    ''' The simple value type as the typed parameter subclasses override it; backed by
+    ''' SimpleTypeValue.
+    ''' </summary>
+    Public Overridable Property SimpleReportParameterType As SimpleReportParameterType
+      Get
+        Return SimpleTypeValue
+      End Get
+      Set(value As SimpleReportParameterType)
+        SimpleTypeValue = value
+      End Set
+    End Property
     ''' <summary>
     ''' Holds the string to be displayed in the GUI as text
     ''' </summary>

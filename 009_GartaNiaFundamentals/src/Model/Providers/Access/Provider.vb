@@ -694,7 +694,7 @@ Namespace Model.Providers.Access
 		''' The brackets are required because Property is a VB keyword. The return type is
 		''' MicrosoftOfficeProperty.Property.
 		''' </summary>
-		Public Overrides ReadOnly Property [Property] As MicrosoftOfficeProperty.Property
+		Public Overrides ReadOnly Property [Property] As Providers.MicrosoftOfficeProperty.Property
 			Get
 				Throw New NotImplementedException
 			End Get

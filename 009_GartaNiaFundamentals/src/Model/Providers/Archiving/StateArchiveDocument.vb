@@ -12,7 +12,7 @@ Namespace Model.Providers.Archiving
         ''' <summary>
         ''' state is a plain Integer, not an enum.
         ''' </summary>
-        Public MustOverride Function LoadByPeriod(periodId As Integer, state As Integer, startID As Integer, getContextDocumentation As Boolean) As GartaNiaDictionary(Of Integer, Document)
+        Public MustOverride Function LoadByPeriod(periodId As Integer, state As Integer, startID As Integer, getContextDocumentation As Boolean) As GartaNiaDictionary(Of Integer, Model.Archiving.Document)
 
     End Class
 

@@ -175,7 +175,7 @@ Namespace Model.Providers.Database
                 sqlCon.Open()
                 sqlCmd.ExecuteNonQuery()
                 ' Return values are only filled once ExecuteNonQuery has finished.
-                addressFormatId = Convert.ToInt32(sqlCmd.Parameters("@ReturnId").Value)
+                addressFormatId = System.Convert.ToInt32(sqlCmd.Parameters("@ReturnId").Value)
             Finally
                 sqlCon.Close()
             End Try

@@ -53,7 +53,7 @@ Namespace Model.Providers.Database
                 sqlCmd.ExecuteNonQuery()
                 ' Return values are only filled once ExecuteNonQuery has finished, so this read
                 ' must stay after it.
-                AddressFormatCountryId = Convert.ToInt32(sqlCmd.Parameters("@ReturnId").Value)
+                AddressFormatCountryId = System.Convert.ToInt32(sqlCmd.Parameters("@ReturnId").Value)
             Finally
                 sqlCon.Close()
                 sqlCon.Dispose()

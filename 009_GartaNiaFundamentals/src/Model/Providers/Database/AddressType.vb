@@ -340,7 +340,7 @@ Public Class AddressType
             dataCommand.ExecuteNonQuery()
             ' Read after execution. Convert.ToInt32 turns DBNull into an InvalidCastException, not
             ' 0.
-            returnId = Convert.ToInt32(dataCommand.Parameters("@ReturnId").Value)
+            returnId = System.Convert.ToInt32(dataCommand.Parameters("@ReturnId").Value)
 
         Finally
             gartaNiaConnection.Close()

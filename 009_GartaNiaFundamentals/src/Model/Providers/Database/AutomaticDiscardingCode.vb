@@ -202,7 +202,7 @@ Namespace Model.Providers.Database
     ''' defaults when omitted.
     ''' </summary>
     Public Overrides Function GetDiscardingDate(tableId As TableId, recordId As Integer, useParentStructure As Boolean, Optional optionalAutomaticDiscardingCodeId As Integer = -1,
-                                                Optional optionalDate As DateTime = CType(Nothing, DateTime), Optional optionalParentTableId As TableId = CType(GartaNia.Fundamentals.Enums.TableId.Unknown, TableId),
+                                                Optional optionalDate As DateTime = CType(Nothing, DateTime), Optional optionalParentTableId As TableId = Enums.TableId.nil,
                                                 Optional optionalParentRecordId As Integer = 0, Optional optionalFileStatusId As Integer = -1,
                                                 Optional optionalDocumentDate As DateTime = CType(Nothing, DateTime)) As DateTime
       Dim cn As New SqlConnection(DatabaseProvider.ConnectionString)
@@ -240,7 +240,7 @@ Namespace Model.Providers.Database
 
       ' A DBNull scalar makes Convert.ToDateTime throw InvalidCastException, so the procedure must
       ' return a date for every call.
-      Dim localTimeDateTime = Convert.ToDateTime(cmd.ExecuteScalar())
+      Dim localTimeDateTime = System.Convert.ToDateTime(cmd.ExecuteScalar())
       ' The offset is the one in force now, not the one on the returned date. With +60 now, a
       ' returned 10:00 becomes 11:00 local, and ToUniversalTime gives 10:00 UTC again only when
       ' +60 also applies on that date; across a daylight-saving change the result moves by the
@@ -357,11 +357,11 @@ Namespace Model.Providers.Database
       objectData.CreatedBy_Name = dr.CreatedBy_Name
       ' Each row triggers two user lookups, one for the creator and one for the last editor, so
       ' loading N codes costs 2N extra lookups.
-      objectData.CreatedBy_DisplayName = Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+      objectData.CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
       objectData.LastEdited = dr.LastEdited
       objectData.LastEditedBy = dr.LastEditedBy
       objectData.LastEditedBy_Name = dr.LastEditedBy_Name
-      objectData.LastEditedBy_DisplayName = Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+      objectData.LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
     End Sub
 
     ''' <summary>

@@ -619,7 +619,7 @@ Namespace Model.Providers.Database
         ''' the returned task completes.
         ''' </summary>
         Public Async Function ContactCustomPropertiesRunAsync(contacts As GartaNiaObjectList(Of Model.AddressBook.Contact),
-                                                              columns As GartaNiaObjectList(Of ExplorerColumnDescriptor),
+                                                              columns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor),
                                                               fieldNameType As Dictionary(Of String, BaseFieldType),
                                                               onlyBuiltInFieldsPresent As Boolean,
                                                               dateFormat As String,
@@ -672,7 +672,7 @@ Namespace Model.Providers.Database
         Public Async Function ProcessContactsColumnsBatchAsync(contacts As GartaNiaObjectList(Of Model.AddressBook.Contact),
                                                                startIndex As Integer,
                                                                endIndex As Integer,
-                                                               columns As GartaNiaObjectList(Of ExplorerColumnDescriptor),
+                                                               columns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor),
                                                                fieldNameType As Dictionary(Of String, BaseFieldType),
                                                                onlyBuiltInFieldsPresent As Boolean,
                                                                dateFormat As String,

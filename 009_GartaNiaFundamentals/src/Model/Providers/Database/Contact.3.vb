@@ -252,9 +252,9 @@ Namespace Model.Providers.Database
 
             Dim primaryOnly As Boolean
             Dim searchFields As New Dictionary(Of String, Fundamentals.Enums.Designer.BaseFieldType)
-            Dim listColumns As New GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor)
-            Dim grid1Columns As New GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor)
-            Dim listColumns2 As New GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor)
+            Dim listColumns As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
+            Dim grid1Columns As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
+            Dim listColumns2 As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
             Dim tableIdEnumBuiltinExplorer As Integer = 0
             Dim metaFormFields As GartaNiaObjectList(Of Fundamentals.Model.MetaForms.Field) = Nothing
             Dim builtinFields As GartaNiaObjectList(Of Fundamentals.Enums.Designer.BuiltInField) = Nothing

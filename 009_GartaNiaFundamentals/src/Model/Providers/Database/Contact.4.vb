@@ -13,26 +13,26 @@ Namespace Model.Providers.Database
         ''' the contact, keyed by column descriptor id. Built-in fields are read from the contact
         ''' itself. Custom fields come from an up-front load or from one lazy extraction.
         ''' </summary>
-        Private Sub FillCustomColumnsProperties(contact As Model.AddressBook.Contact, columns As GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor), fieldNameType As Dictionary(Of String, Enums.Designer.BaseFieldType), onlyBuiltInFieldsPresent As Boolean, dateFormat As String, timeFormat As String, explorerViewRowCount As Integer, localOffsetHoursSummer As Integer, localOffsetHoursWinter As Integer, cultureName As String, fieldExtractorCache As FieldExtractorCache)
+        Private Sub FillCustomColumnsProperties(contact As Model.AddressBook.Contact, columns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor), fieldNameType As Dictionary(Of String, Enums.Designer.BaseFieldType), onlyBuiltInFieldsPresent As Boolean, dateFormat As String, timeFormat As String, explorerViewRowCount As Integer, localOffsetHoursSummer As Integer, localOffsetHoursWinter As Integer, cultureName As String, fieldExtractorCache As FieldExtractorCache)
 
             ' This is an admin setting, read once per call. When it is False the custom values are
             ' not preloaded, and the lazy extraction below is passed False as well.
-            Dim includeCustomFields As Boolean = CType(Settings.AllSettings(Setting.SettingEnum.explorer_list_include_custom_fields).Value, Setting.BooleanValue)(Setting.TypeSetting.AdminSetting)
+            Dim includeCustomFields As Boolean = CType(Settings.AllSettings(GartaNia.Fundamentals.Model.Setting.SettingEnum.explorer_list_include_custom_fields).Value, Setting.BooleanValue)(GartaNia.Fundamentals.Model.Setting.TypeSetting.AdminSetting)
             Dim dictionaryColumnTextValues As Dictionary(Of String, String)
             Dim dictionaryRawValues As Dictionary(Of String, String)
-            Dim tmpColumns As GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor)
+            Dim tmpColumns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
             Dim tmpExplorerColumnDescriptorResponse As GartaNiaDictionary(Of Integer, String)
             Dim tmpExplorerCellFormattingRuleResponse As GartaNiaObjectList(Of Integer)
             Dim customFieldsLoaded As Boolean
 
-            Dim customFieldValues As GartaNiaObjectList(Of Explorers.ObjectCustomFieldValue) = Nothing
+            Dim customFieldValues As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ObjectCustomFieldValue) = Nothing
             ' With no columns, nothing is built and the contact's existing response collections
             ' are left unchanged.
             If columns IsNot Nothing AndAlso columns.Count > 0 Then
 
                 dictionaryColumnTextValues = New Dictionary(Of String, String)
                 dictionaryRawValues = New Dictionary(Of String, String)
-                tmpColumns = New GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor)
+                tmpColumns = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
                 tmpExplorerColumnDescriptorResponse = New GartaNiaDictionary(Of Integer, String)
                 tmpExplorerCellFormattingRuleResponse = New GartaNiaObjectList(Of Integer)
                 customFieldsLoaded = False
@@ -43,7 +43,7 @@ Namespace Model.Providers.Database
                         customFieldValues = Explorers.ObjectCustomFieldValue.LoadByObjectId(DatabaseProvider, contact.ContactId, TableId.contact)
                     End If
                     If customFieldValues IsNot Nothing AndAlso customFieldValues.Count > 0 Then
-                        For Each item As Explorers.ObjectCustomFieldValue In customFieldValues
+                        For Each item As GartaNia.Fundamentals.Model.Explorers.ObjectCustomFieldValue In customFieldValues
                             ' Keys are lower-cased so that column field names match regardless of
                             ' case. A duplicate field name keeps its first value here.
                             If Not dictionaryColumnTextValues.ContainsKey(item.FieldName.ToLower()) Then
@@ -60,10 +60,10 @@ Namespace Model.Providers.Database
                     End If
                 End If
 
-                For Each column As Explorers.ExplorerColumnDescriptor In columns
+                For Each column As GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor In columns
                     ' Each column is cloned, and the clone carries the values for this contact, so
                     ' the descriptors in columns are not given one contact's values.
-                    Dim newColumn As Explorers.ExplorerColumnDescriptor = column.Clone(False)
+                    Dim newColumn As GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor = column.Clone(False)
                     Dim tmpFieldNameValue As New Dictionary(Of String, String)
                     For Each fieldName As String In newColumn.Fields
                         ' Fields missing from fieldNameType are skipped entirely. They get no
@@ -85,7 +85,7 @@ Namespace Model.Providers.Database
                                             customFieldValues = Explorers.ObjectCustomFieldValue.ExtractByObjectId(DatabaseProvider, contact.ContactId, TableId.contact, includeCustomFields, "")
                                             customFieldsLoaded = True
                                             If customFieldValues IsNot Nothing Then
-                                                For Each item As Explorers.ObjectCustomFieldValue In customFieldValues
+                                                For Each item As GartaNia.Fundamentals.Model.Explorers.ObjectCustomFieldValue In customFieldValues
                                                     ' Here a later value for the same lower-cased name
                                                     ' overwrites an earlier one. In the preload above,
                                                     ' the first value wins.
@@ -363,10 +363,10 @@ Namespace Model.Providers.Database
             ' Output parameter values stay readable after the connection is closed. If the
             ' procedure leaves one of them NULL, Convert.ToInt32 throws on DBNull instead of
             ' returning 0.
-            totalContactsInList = Convert.ToInt32(myCommand.Parameters("@totalContactsInList").Value)
-            totalContactsInLetter = Convert.ToInt32(myCommand.Parameters("@totalContactsInLetter").Value)
-            visibleContactsInList = Convert.ToInt32(myCommand.Parameters("@visibleContactsInList").Value)
-            visibleContactsInLetter = Convert.ToInt32(myCommand.Parameters("@visibleContactsInLetter").Value)
+            totalContactsInList = System.Convert.ToInt32(myCommand.Parameters("@totalContactsInList").Value)
+            totalContactsInLetter = System.Convert.ToInt32(myCommand.Parameters("@totalContactsInLetter").Value)
+            visibleContactsInList = System.Convert.ToInt32(myCommand.Parameters("@visibleContactsInList").Value)
+            visibleContactsInLetter = System.Convert.ToInt32(myCommand.Parameters("@visibleContactsInLetter").Value)
         End Sub
 
         ''' <summary>

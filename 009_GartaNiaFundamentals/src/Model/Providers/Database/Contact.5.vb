@@ -620,13 +620,13 @@ Namespace Model.Providers.Database
             objectData.CreatedBy_Name = dr.CreatedBy_Name
 
             ' Each change-management field costs one user lookup.
-            objectData.CreatedBy_DisplayName = UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+            objectData.CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
 
             objectData.LastEdited = dr.LastEdited
             objectData.LastEditedBy = dr.LastEditedBy
             objectData.LastEditedBy_Name = dr.LastEditedBy_Name
 
-            objectData.LastEditedBy_DisplayName = UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+            objectData.LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
 
 
             objectData.CustomData = dr.CustomData

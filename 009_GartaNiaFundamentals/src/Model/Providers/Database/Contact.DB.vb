@@ -263,19 +263,19 @@ Namespace Model.Providers.Database
             Dim customPropertiesTasks As FieldExtractorCache
             Dim customFields As Dictionary(Of String, GartaNia.Fundamentals.Enums.Designer.BaseFieldType)
             Dim customFieldsShowInExplorerAsDisplayName As Boolean
-            Dim explorerViewColumns As GartaNiaObjectList(Of ExplorerColumnDescriptor)
-            Dim explorerViewExtensionColumns As GartaNiaObjectList(Of ExplorerColumnDescriptor)
-            Dim explorerViewCustomColumns As GartaNiaObjectList(Of ExplorerColumnDescriptor)
+            Dim explorerViewColumns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
+            Dim explorerViewExtensionColumns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
+            Dim explorerViewCustomColumns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
             Dim explorerViewPercentColumns As Integer
-            Dim viewFields As GartaNiaObjectList(Of Field) = Nothing
+            Dim viewFields As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field) = Nothing
             Dim viewBuiltInFields As GartaNiaObjectList(Of GartaNia.Fundamentals.Enums.Designer.BuiltInField) = Nothing
 
             ' These collections must exist before the call, which fills them in place. The count
             ' of explorerViewColumns later decides whether the custom-property pass runs at all.
             customFields = New System.Collections.Generic.Dictionary(Of String, GartaNia.Fundamentals.Enums.Designer.BaseFieldType)
-            explorerViewColumns = New GartaNiaObjectList(Of ExplorerColumnDescriptor)
-            explorerViewExtensionColumns = New GartaNiaObjectList(Of ExplorerColumnDescriptor)
-            explorerViewCustomColumns = New GartaNiaObjectList(Of ExplorerColumnDescriptor)
+            explorerViewColumns = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
+            explorerViewExtensionColumns = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
+            explorerViewCustomColumns = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
 
             'We need all explorer view columns and to be able to check if we need custom properties for every record
             'Only Related Contacts explorer view may have custom columns and address columns. Search explorer view may have columns from extended tables.
@@ -484,20 +484,20 @@ Namespace Model.Providers.Database
             Dim customPropertiesTasks As FieldExtractorCache
             Dim customFields As Dictionary(Of String, GartaNia.Fundamentals.Enums.Designer.BaseFieldType)
             Dim customFieldsShowInExplorerAsDisplayName As Boolean
-            Dim explorerViewColumns As GartaNiaObjectList(Of ExplorerColumnDescriptor)
-            Dim explorerViewExtensionColumns As GartaNiaObjectList(Of ExplorerColumnDescriptor)
-            Dim explorerViewCustomColumns As GartaNiaObjectList(Of ExplorerColumnDescriptor)
+            Dim explorerViewColumns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
+            Dim explorerViewExtensionColumns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
+            Dim explorerViewCustomColumns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
             Dim explorerViewPercentColumns As Integer
-            Dim viewFields As GartaNiaObjectList(Of Field) = Nothing
+            Dim viewFields As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field) = Nothing
             Dim viewBuiltInFields As GartaNiaObjectList(Of GartaNia.Fundamentals.Enums.Designer.BuiltInField) = Nothing
 
             ' As in LoadChildrenForExplorer, these are filled in place by
             ' GetExplorerViewInformation, and explorerViewColumns gates the custom-property pass
             ' below.
             customFields = New System.Collections.Generic.Dictionary(Of String, GartaNia.Fundamentals.Enums.Designer.BaseFieldType)
-            explorerViewColumns = New GartaNiaObjectList(Of ExplorerColumnDescriptor)
-            explorerViewExtensionColumns = New GartaNiaObjectList(Of ExplorerColumnDescriptor)
-            explorerViewCustomColumns = New GartaNiaObjectList(Of ExplorerColumnDescriptor)
+            explorerViewColumns = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
+            explorerViewExtensionColumns = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
+            explorerViewCustomColumns = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
 
             'We need all explorer view columns and to be able to check if we need custom properties for every record
             'Only Related Contacts explorer view may have custom columns and address columns. Search explorer view may have columns from extended tables.

@@ -79,7 +79,7 @@ Namespace Model.Providers.Database
             Dim RemoveGarbageSortingName = CommonEnums.SettingEnum.RemoveGarbageSortingName
             Dim setting = AllSettings.Item(RemoveGarbageSortingName)
             Dim DropDownSetting = CType(setting.Value, GartaNia.Fundamentals.Model.Setting.DropDownValueNew)
-            Dim OrderByValue = CType(DropDownSetting.Item(GartaNia.Fundamentals.Model.Setting.TypeSetting.UserSetting), GartaNia.Fundamentals.Model.Setting.SettingDropDownItemNew)
+            Dim OrderByValue = CType(DropDownSetting(GartaNia.Fundamentals.Model.Setting.TypeSetting.UserSetting), GartaNia.Fundamentals.Model.Setting.SettingDropDownItemNew)
             Return OrderByValue = SettingDropDownItemNew.Yes
         End Function
 
@@ -544,8 +544,8 @@ Namespace Model.Providers.Database
             Dim IsAdministrator As Boolean = False
             Dim CustomColumn As New Dictionary(Of String, BaseFieldType)
 
-            Dim ColumnViewColumnsListForMainInfo As New GartaNiaObjectList(Of ExplorerColumnDescriptor)()
-            Dim ColumnViewColumnsListForAdditionalInfo As New GartaNiaObjectList(Of ExplorerColumnDescriptor)()
+            Dim ColumnViewColumnsListForMainInfo As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)()
+            Dim ColumnViewColumnsListForAdditionalInfo As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)()
             Dim LastEditedIndex As Integer = 0
             OrganizationHierachy.GetExplorerViewInformation(Me.DatabaseProvider,
                                                             explorerViewId,

@@ -756,7 +756,7 @@ Namespace Model.Providers.Database
         ' the next line and not before.
         sqlCommand.ExecuteNonQuery()
         ' A procedure that ends without an explicit RETURN value gives 0 here.
-        returnValue = Convert.ToInt32(sqlCommand.Parameters("@ReturnId").Value)
+        returnValue = System.Convert.ToInt32(sqlCommand.Parameters("@ReturnId").Value)
       Finally
         ' Runs on success and failure alike. Close on a connection that never opened does not
         ' throw.

@@ -99,7 +99,7 @@ Namespace Model.Providers.Database
 
                 cn.Open()
                 cm.ExecuteNonQuery()
-                result = Convert.ToInt32(cm.Parameters("@ReturnId").Value)
+                result = System.Convert.ToInt32(cm.Parameters("@ReturnId").Value)
             Finally
                 cn.Close()
                 cn.Dispose()

@@ -10,7 +10,7 @@ Namespace Model.Providers.Database
     Partial Public Class OrganizationHierachy
         Inherits Fundamentals.Model.Providers.OrganizationHierachy
 
-        Private Overloads Sub FillProperties(ByVal item As Document, ByVal OUDR As OrganizationHierachy.OrganizationHierachy_LoadAgendaItemById)
+        Private Overloads Sub FillProperties(ByVal item As HierachyItems.Organization.Document, ByVal OUDR As OrganizationHierachy.OrganizationHierachy_LoadAgendaItemById)
             With item
                 .Id = OUDR.id
                 .Type = NodeType.Document
@@ -86,9 +86,9 @@ Namespace Model.Providers.Database
                 ' A FileId of -1 marks the row as a custom template; any other value, including 0,
                 ' makes it an ordinary document.
                 If .FileId = -1 Then
-                    .DocumentUsageType = Document.DocumentUsageTypes.CustomTemplate
+                    .DocumentUsageType = GartaNia.Fundamentals.Model.HierachyItems.Organization.Document.DocumentUsageTypes.CustomTemplate
                 Else
-                    .DocumentUsageType = Document.DocumentUsageTypes.Document
+                    .DocumentUsageType = GartaNia.Fundamentals.Model.HierachyItems.Organization.Document.DocumentUsageTypes.Document
                 End If
                 .DocumentType = CType(OUDR.DocumentType, DocumentType)
                 .HasShortcut = OUDR.HasShortcut
@@ -132,7 +132,7 @@ Namespace Model.Providers.Database
             Try
                 OUDR = New OrganizationHierachy_LoadDailyMail(OrganizationHierachy_LoadDailyMail_DR())
                 While OUDR.Read
-                    Dim rec As Document
+                    Dim rec As GartaNia.Fundamentals.Model.Document
                     rec = New Document(DatabaseProvider)
                     FillProperties(rec, OUDR)
                     rec.IsShortCut = False
@@ -251,7 +251,7 @@ Namespace Model.Providers.Database
                 OUDR = New OrganizationHierachy_LoadArchiveDocumentsByParent(OrganizationHierachy_LoadArchiveDocumentsByParent_DR(parentId, parentType, pageNumber))
                 Dim first = True
                 While OUDR.Read
-                    Dim rec As Document
+                    Dim rec As GartaNia.Fundamentals.Model.Document
                     rec = New Document(DatabaseProvider)
                     ' The third argument is True only for the first row read, and False for every
                     ' later row on the page.
@@ -358,7 +358,7 @@ Namespace Model.Providers.Database
             Try
                 OUDR = New OrganizationHierachy_LoadTemplateArchiveDocumentsByParent(OrganizationHierachy_LoadTemplateArchiveDocumentsByParent_DR(parentId, parentType))
                 While OUDR.Read
-                    Dim rec As Document
+                    Dim rec As GartaNia.Fundamentals.Model.Document
                     rec = New Document(DatabaseProvider)
                     FillProperties(rec, OUDR)
                     rec.IsShortCut = False

@@ -24,7 +24,7 @@ Namespace Model.Providers.Database
         ''' Returns the id from the procedure's return value. It stays 0 if building or running the
         ''' command fails.
         ''' </summary>
-        Public Overrides Function Save(log As Log) As Integer
+        Public Overrides Function Save(log As Model.DigitalPost.Log) As Integer
             Dim CN As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
             Dim CM As New SqlClient.SqlCommand("DigitalPostLog_Save", CN)
 

@@ -374,7 +374,7 @@ Namespace Model.Providers.Database
         End Get
       End Property
 
-      Public ReadOnly Property ContactOptions As AddressBook.Contact.OptionsEnum
+      Public ReadOnly Property ContactOptions As GartaNia.Fundamentals.Model.AddressBook.Contact.OptionsEnum
         Get
           Return CType(GetInteger(_ContactOptions), AddressBook.Contact.OptionsEnum)
         End Get

@@ -86,9 +86,9 @@ Namespace Model.Providers.Database
 
           ' This load sits outside the inner Try blocks, so an exception here also ends the loop
           ' through the outer Catch.
-          Dim user = Users.User.LoadById(Me.DatabaseProvider, dataReaderCreatedBy, False, False)
+          Dim user = GartaNia.Fundamentals.Model.Users.User.LoadById(Me.DatabaseProvider, dataReaderCreatedBy, False, False)
 
-          Dim systemAlert As Alert.SystemAlert = Alert.SystemAlert.Create(Me.DatabaseProvider)
+          Dim systemAlert As GartaNia.Fundamentals.Model.Alert.SystemAlert = GartaNia.Fundamentals.Model.Alert.SystemAlert.Create(Me.DatabaseProvider)
 
           Try
             With systemAlert
@@ -420,10 +420,10 @@ Namespace Model.Providers.Database
       Dim cmd As New SqlCommand("DigitalPostShipment_LoadBySearchQuery", cn)
 
       ' Each date passes through CorrectDateToDBDate before it is bound as a SQL DateTime.
-      cmd.Parameters.Add("@StartedDateFrom", SqlDbType.DateTime).Value = General.CorrectDateToDBDate(searchQuery.StartedDateFrom)
-      cmd.Parameters.Add("@StartedDateTo", SqlDbType.DateTime).Value = General.CorrectDateToDBDate(searchQuery.StartedDateTo)
-      cmd.Parameters.Add("@DeliveryDateFrom", SqlDbType.DateTime).Value = General.CorrectDateToDBDate(searchQuery.DeliveryDateFrom)
-      cmd.Parameters.Add("@DeliveryDateTo", SqlDbType.DateTime).Value = General.CorrectDateToDBDate(searchQuery.DeliveryDateTo)
+      cmd.Parameters.Add("@StartedDateFrom", SqlDbType.DateTime).Value = GartaNia.Fundamentals.General.CorrectDateToDBDate(searchQuery.StartedDateFrom)
+      cmd.Parameters.Add("@StartedDateTo", SqlDbType.DateTime).Value = GartaNia.Fundamentals.General.CorrectDateToDBDate(searchQuery.StartedDateTo)
+      cmd.Parameters.Add("@DeliveryDateFrom", SqlDbType.DateTime).Value = GartaNia.Fundamentals.General.CorrectDateToDBDate(searchQuery.DeliveryDateFrom)
+      cmd.Parameters.Add("@DeliveryDateTo", SqlDbType.DateTime).Value = GartaNia.Fundamentals.General.CorrectDateToDBDate(searchQuery.DeliveryDateTo)
       ' Because the size is 500, SqlClient cuts a longer id list to 500 characters when it sends
       ' the parameter.
       cmd.Parameters.Add("@CreatedByUserIdList", SqlDbType.NVarChar, 500).Value = searchQuery.SearchUserIdList

@@ -166,7 +166,7 @@ Namespace Model.Providers.Database
                 .Link = dr.Link
                 .LinkType = dr.LinkType
                 .MailListId = dr.MailListId
-                .TreePath = PathElement.GetPathString(DatabaseProvider, dr.DocumentId, NodeType.Document, False, False)
+                .TreePath = GartaNia.Fundamentals.Model.PathElement.GetPathString(DatabaseProvider, dr.DocumentId, NodeType.Document, False, False)
 
                 ' LatestVersion is only created when the row carries a version id above 0.
                 ' Otherwise it keeps whatever the new Document holds, and callers must allow for
@@ -212,7 +212,7 @@ Namespace Model.Providers.Database
                 ' for each level. The nested load opens its own connection, so it does not collide
                 ' with the reader that is still open here. The flag is only ever set to True and
                 ' is never cleared here.
-                If (.FileId <= 0 AndAlso .Type <> DocumentType.Template AndAlso .ParentType = NodeType.Document) Then
+                If (.FileId <= 0 AndAlso .Type <> Enums.DocumentType.Template AndAlso .ParentType = NodeType.Document) Then
                     Dim parentDocument = GartaNia.Fundamentals.Model.Document.LoadById(DatabaseProvider, .ParentId, False, False, False, False, False, False, False)
                     If (parentDocument IsNot Nothing AndAlso parentDocument.IsNotJournalizedDailyMailDocument) Then
                         .IsAttachmentToNotJournalizedDailyMail = True
@@ -494,7 +494,7 @@ Namespace Model.Providers.Database
                 ' This is the same parent check as in the other overload: a fileless non-template
                 ' document under a document costs one extra load for each parent level. The flag
                 ' is only ever set to True.
-                If (.FileId <= 0 AndAlso .Type <> DocumentType.Template AndAlso .ParentType = NodeType.Document) Then
+                If (.FileId <= 0 AndAlso .Type <> Enums.DocumentType.Template AndAlso .ParentType = NodeType.Document) Then
                     Dim parentDocument = GartaNia.Fundamentals.Model.Document.LoadById(DatabaseProvider, .ParentId, False, False, False, False, False, False, False)
                     If (parentDocument IsNot Nothing AndAlso parentDocument.IsNotJournalizedDailyMailDocument) Then
                         .IsAttachmentToNotJournalizedDailyMail = True

@@ -61,7 +61,7 @@ Namespace Model.Providers.Database
         ''' One attempt at the Document_CheckIn procedure. CheckIn calls this again when the attempt
         ''' fails with a deadlock.
         ''' </summary>
-        Private Function CheckInRetry(documentVersion As DocumentVersion, documentId As Integer, actionType As ActionType, docsOpen As Boolean, userId As Integer, logActionType As GartaNia.Fundamentals.Model.Log.LogEntry.ActionType, setlastEditedDate As Boolean, pathToThumbnail As String, setCurrentPublished As Boolean, lastEditedDate As Date, publishedDate As Date, skipChangingLastEditedPublished As Boolean, ByRef feedBackMessages As String, ByRef prev_pathToThumbnail As String) As Integer
+        Private Function CheckInRetry(documentVersion As GartaNia.Fundamentals.Model.DocumentVersion, documentId As Integer, actionType As ActionType, docsOpen As Boolean, userId As Integer, logActionType As GartaNia.Fundamentals.Model.Log.LogEntry.ActionType, setlastEditedDate As Boolean, pathToThumbnail As String, setCurrentPublished As Boolean, lastEditedDate As Date, publishedDate As Date, skipChangingLastEditedPublished As Boolean, ByRef feedBackMessages As String, ByRef prev_pathToThumbnail As String) As Integer
             If General.DEBUG_74439 Then
                 Dim stringBuilder As New StringBuilder()
                 If Not String.IsNullOrEmpty(documentVersion.Description) Then stringBuilder.AppendLine($"documentVersion.Description: {documentVersion.Description}")
@@ -299,7 +299,7 @@ Namespace Model.Providers.Database
                 For Each objectdata As GartaNia.Fundamentals.Model.Document In ObjectList
                     ' Convert.ToInt32 throws on an entry that is not a number, including the empty
                     ' entry after a trailing comma.
-                    If Convert.ToInt32(idArray(i)) = objectdata.Id Then
+                    If System.Convert.ToInt32(idArray(i)) = objectdata.Id Then
                         ObjectListSorted.Add(objectdata)
                     End If
                 Next
@@ -334,11 +334,11 @@ Namespace Model.Providers.Database
                 .Created = dr.Created
                 .CreatedBy = dr.CreatedBy
                 .CreatedBy_Name = dr.CreatedBy_Name
-                .CreatedBy_DisplayName = UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+                .CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
                 .LastEdited = dr.LastEdited
                 .LastEditedBy = dr.LastEditedBy
                 .LastEditedBy_Name = dr.LastEditedBy_Name
-                .LastEditedBy_DisplayName = UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+                .LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
                 ' Set to load time, not read from the row.
                 .LastUsed = DateTime.Now
                 .Locked = dr.Locked
@@ -350,7 +350,7 @@ Namespace Model.Providers.Database
                 .Published = dr.Published
                 .PublishedBy = dr.PublishedBy
                 .PublishedBy_Name = dr.PublishedBy_Name
-                .PublishedBy_DisplayName = UserInformation.LoadById(Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
+                .PublishedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
                 ' Any nonzero IsOffline value counts as offline.
                 .IsOffline = Not dr.IsOffline = 0
                 .Status = dr.Status
@@ -360,11 +360,11 @@ Namespace Model.Providers.Database
                 .DeletedRefNodeId = dr.DeletedRefNodeId
                 .DeletedRefNodeType = CType(dr.DeletedNodeType, NodeType)
                 ' No stored name is passed here, unlike the other user lookups.
-                .DeletedBy = UserInformation.LoadById(Provider, dr.DeletedBy, "")
+                .DeletedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.DeletedBy, "")
                 .Properties_LastEdited = dr.Properties_LastEdited
                 .Properties_LastEditedBy = dr.Properties_LastEditedBy
                 .Properties_LastEditedBy_Name = dr.Properties_LastEditedBy_Name
-                .Properties_LastEditedBy_DisplayName = UserInformation.LoadById(Provider, dr.Properties_LastEditedBy, dr.Properties_LastEditedBy_Name).DisplayName
+                .Properties_LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.Properties_LastEditedBy, dr.Properties_LastEditedBy_Name).DisplayName
                 .Link = dr.Link
                 .LinkType = CType(dr.LinkType, LinkType)
                 .MailListId = dr.MailListId
@@ -378,7 +378,7 @@ Namespace Model.Providers.Database
                         .Created = dr.vCreated
                         .CreatedById = dr.vCreatedBy
                         .CreatedByName = dr.vCreatedBy_Name
-                        .CreatedBy = UserInformation.LoadById(Provider, dr.vCreatedBy, dr.vCreatedBy_Name)
+                        .CreatedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.vCreatedBy, dr.vCreatedBy_Name)
                         .DocumentId = dr.RefDocumentId
                         .MajorVersion = dr.MajorVersion
                         .MinorVersion = dr.MinorVersion
@@ -400,7 +400,7 @@ Namespace Model.Providers.Database
 
                 ' Each matching row costs one extra document load from the database, to look at
                 ' the parent document.
-                If .FileId <= 0 AndAlso .Type <> DocumentType.Template AndAlso .ParentType = NodeType.MailListFolder Then
+                If .FileId <= 0 AndAlso .Type <> Enums.DocumentType.Template AndAlso .ParentType = NodeType.MailListFolder Then
                     Dim myDoc As GartaNia.Fundamentals.Model.Document = GartaNia.Fundamentals.Model.Document.LoadById(DatabaseProvider, .ParentId, False, False, False, False, False, False, False)
                     If (myDoc IsNot Nothing) Then
                         If myDoc.IsNotJournalizedDailyMailDocument Then
@@ -462,7 +462,7 @@ Namespace Model.Providers.Database
                 ' Read in Finally, after dr.Close, because SqlClient fills output parameters only
                 ' once the reader is closed. The command must have been set by the call that
                 ' opened the reader, otherwise this line throws.
-                documentCountFromStartRow = Convert.ToInt32(_DocumentCountFromStartRow.Parameters("@DocumentCountFromStartRow").Value)
+                documentCountFromStartRow = System.Convert.ToInt32(_DocumentCountFromStartRow.Parameters("@DocumentCountFromStartRow").Value)
             End Try
 
             Return objectList
@@ -492,22 +492,22 @@ Namespace Model.Providers.Database
             ObjectData.Created = dr.Created
             ObjectData.CreatedBy = dr.CreatedBy
             ObjectData.CreatedBy_Name = dr.CreatedBy_Name
-            ObjectData.CreatedBy_DisplayName = UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+            ObjectData.CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
             ObjectData.LastEdited = dr.LastEdited
             ObjectData.LastEditedBy = dr.LastEditedBy
             ObjectData.LastEditedBy_Name = dr.LastEditedBy_Name
-            ObjectData.LastEditedBy_DisplayName = UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+            ObjectData.LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
             ObjectData.LastUsed = DateTime.Now
             ObjectData.Published = dr.Published
             ObjectData.PublishedBy = dr.PublishedBy
             ObjectData.PublishedBy_Name = dr.PublishedBy_Name
-            ObjectData.PublishedBy_DisplayName = UserInformation.LoadById(Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
+            ObjectData.PublishedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
             ObjectData.Type = CType(dr.Type, DocumentType)
             ObjectData.TemplateId = dr.TemplateId
             ObjectData.Properties_LastEdited = dr.Properties_LastEdited
             ObjectData.Properties_LastEditedBy = dr.Properties_LastEditedBy
             ObjectData.Properties_LastEditedBy_Name = dr.Properties_LastEditedBy_Name
-            ObjectData.Properties_LastEditedBy_DisplayName = UserInformation.LoadById(Provider, dr.Properties_LastEditedBy, dr.Properties_LastEditedBy_Name).DisplayName
+            ObjectData.Properties_LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.Properties_LastEditedBy, dr.Properties_LastEditedBy_Name).DisplayName
             ObjectData.Link = dr.Link
             ObjectData.LinkType = CType(dr.LinkType, LinkType)
             ObjectData.MailListId = dr.MailListId

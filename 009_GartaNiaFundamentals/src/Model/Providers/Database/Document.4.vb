@@ -88,7 +88,7 @@ Partial Public Class Document
             ' SqlClient fills output parameters only after the data reader is closed, so this read
             ' has to stay after dr.Close(). Inside the loop it would not hold the count yet.
             ' Because it sits in Finally, it also runs when reading the rows fails.
-            TotalCheckedOutDocumentsCount = Convert.ToInt32(currentSqlCommand.Parameters.Item("@TotalCheckedOutDocumentsCount").Value)
+            TotalCheckedOutDocumentsCount = System.Convert.ToInt32(currentSqlCommand.Parameters.Item("@TotalCheckedOutDocumentsCount").Value)
         End Try
 
         Return oResult

@@ -137,11 +137,11 @@ Namespace Model.Providers.Database
                 ' Each display name needs a separate user lookup. This method makes three per
                 ' document, for creator, last editor and publisher. The name from the row is
                 ' passed along with the id.
-                .CreatedBy_DisplayName = Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+                .CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
                 .LastEdited = dr.LastEdited
                 .LastEditedBy = dr.LastEditedBy
                 .LastEditedBy_Name = dr.LastEditedBy_Name
-                .LastEditedBy_DisplayName = Users.UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+                .LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
                 .Type = CType(dr.Type, Enums.DocumentType)
                 .TemplateId = dr.TemplateId
                 .Summary = dr.Summary
@@ -149,20 +149,20 @@ Namespace Model.Providers.Database
                 .Published = dr.Published
                 .PublishedBy = dr.PublishedBy
                 .PublishedBy_Name = dr.PublishedBy_Name
-                .PublishedBy_DisplayName = Users.UserInformation.LoadById(Me.Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
+                .PublishedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
                 .Description = dr.Description
                 .PathToPreview = dr.PathToPreview
                 .PathToThumbnail = dr.PathToThumbnail
                 ' Only template documents get a template path. All other types get String.Empty,
                 ' so TemplatePath is never Nothing after this method.
                 If .Type = Enums.DocumentType.TemplateDocument Then
-                    .TemplatePath = PathElement.GetPathString(DatabaseProvider, dr.DocumentId, Enums.NodeType.DocumentType, False, False)
+                    .TemplatePath = GartaNia.Fundamentals.Model.PathElement.GetPathString(DatabaseProvider, dr.DocumentId, Enums.NodeType.DocumentType, False, False)
                 Else
                     .TemplatePath = String.Empty
                 End If
                 ' GetPathString is called once per row and twice for template documents. Large
                 ' result sets therefore cause extra lookups beyond the single reader.
-                .TreePath = PathElement.GetPathString(DatabaseProvider, dr.DocumentId, Enums.NodeType.Document, False, False)
+                .TreePath = GartaNia.Fundamentals.Model.PathElement.GetPathString(DatabaseProvider, dr.DocumentId, Enums.NodeType.Document, False, False)
                 ' The offline state from the row is used only when the document reports itself as
                 ' offline. Otherwise it is forced to NotSet, whatever the row contains.
                 If (.IsOffline = True) Then
@@ -320,7 +320,7 @@ Namespace Model.Providers.Database
             ObjectData.CreatedBy_Name = dr.CreatedBy_Name
             ' One user lookup per row is made for the creator's display name. The last editor's
             ' display name is not filled in by this loader.
-            ObjectData.CreatedBy_DisplayName = Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+            ObjectData.CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
 
             ObjectData.LastEdited = dr.LastEdited
             ObjectData.LastEditedBy = dr.LastEditedBy
@@ -380,7 +380,7 @@ Namespace Model.Providers.Database
 
             ObjectData.CreatedBy = dr.CreatedBy
             ObjectData.CreatedBy_Name = dr.CreatedBy_Name
-            ObjectData.CreatedBy_DisplayName = Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+            ObjectData.CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
 
             ObjectData.LastEdited = dr.LastEdited
             ObjectData.LastEditedBy = dr.LastEditedBy
@@ -441,7 +441,7 @@ Namespace Model.Providers.Database
 
             ObjectData.CreatedBy = dr.CreatedBy
             ObjectData.CreatedBy_Name = dr.CreatedBy_Name
-            ObjectData.CreatedBy_DisplayName = Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+            ObjectData.CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
 
             ObjectData.LastEdited = dr.LastEdited
             ObjectData.LastEditedBy = dr.LastEditedBy
@@ -519,7 +519,7 @@ Namespace Model.Providers.Database
 
             ObjectData.CreatedBy = dr.CreatedBy
             ObjectData.CreatedBy_Name = dr.CreatedBy_Name
-            ObjectData.CreatedBy_DisplayName = Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+            ObjectData.CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
 
             ObjectData.LastEdited = dr.LastEdited
             ObjectData.LastEditedBy = dr.LastEditedBy

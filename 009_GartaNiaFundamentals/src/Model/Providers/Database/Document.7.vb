@@ -412,11 +412,11 @@ Partial Public Class Document : Inherits GartaNia.Fundamentals.Model.Providers.D
 			.CreatedBy_Name = dr.CreatedBy_Name
 			' A display-name lookup runs for every row, once for the creator and again for the
 			' last editor below, so the cost grows with the number of references.
-			.CreatedBy_DisplayName = Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+			.CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
 			.LastEdited = dr.LastEdited
 			.LastEditedBy = dr.LastEditedBy
 			.LastEditedBy_Name = dr.LastEditedBy_Name
-			.LastEditedBy_DisplayName = Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+			.LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
 
 			' LatestVersion is left unset when the row carries no version id above zero.
 			If dr.DocumentVersionId > 0 Then

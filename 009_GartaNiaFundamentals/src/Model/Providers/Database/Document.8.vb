@@ -127,7 +127,7 @@ Partial Public Class Document
 
       Dim exeption As New Exception(message, ex)
       ' The logged text carries the ids, both paths and the full exception with its stack trace.
-      Log.LogException.LogFromService(DatabaseProvider, message & vbCrLf & ex.ToString, Log.ExceptionType.Server)
+      Log.LogException.LogFromService(DatabaseProvider, message & vbCrLf & ex.ToString, GartaNia.Fundamentals.Model.Log.ExceptionType.Server)
 
       ' A bare Throw rethrows the original exception with its stack trace, so the caller sees the
       ' database error itself.
@@ -177,7 +177,7 @@ Partial Public Class Document
       message = String.Format("MakeThumbnailDefault: documentId - {0}, pageNumber - {1}", documentId.ToString(), pageNumber.ToString())
 
       Dim exeption As New Exception(message, ex)
-      Log.LogException.LogFromService(DatabaseProvider, message & vbCrLf & ex.ToString, Log.ExceptionType.Server)
+      Log.LogException.LogFromService(DatabaseProvider, message & vbCrLf & ex.ToString, GartaNia.Fundamentals.Model.Log.ExceptionType.Server)
 
       Throw
     Finally
@@ -296,11 +296,11 @@ Partial Public Class Document
     ObjectData.CreatedBy_Name = dr.CreatedBy_Name
     ' Each row makes three calls to UserInformation.LoadById here, so the load time grows with the
     ' number of rows.
-    ObjectData.CreatedBy_DisplayName = Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+    ObjectData.CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
     ObjectData.LastEdited = dr.LastEdited
     ObjectData.LastEditedBy = dr.LastEditedBy
     ObjectData.LastEditedBy_Name = dr.LastEditedBy_Name
-    ObjectData.LastEditedBy_DisplayName = Users.UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+    ObjectData.LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
     ' LastUsed is the local load time, not a value read from the database.
     ObjectData.LastUsed = DateTime.Now
     ObjectData.Published = dr.Published
@@ -310,7 +310,7 @@ Partial Public Class Document
     ObjectData.Properties_LastEdited = dr.Properties_LastEdited
     ObjectData.Properties_LastEditedBy = dr.Properties_LastEditedBy
     ObjectData.Properties_LastEditedBy_Name = dr.Properties_LastEditedBy_Name
-    ObjectData.Properties_LastEditedBy_DisplayName = Users.UserInformation.LoadById(Me.Provider, dr.Properties_LastEditedBy, dr.Properties_LastEditedBy_Name).DisplayName
+    ObjectData.Properties_LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.Properties_LastEditedBy, dr.Properties_LastEditedBy_Name).DisplayName
     ObjectData.Link = dr.Link
     ObjectData.LinkType = CType(dr.LinkType, Enums.LinkType)
     ObjectData.MailListId = dr.MailListId
@@ -619,11 +619,11 @@ Partial Public Class Document
     ObjectData.Created = dr.Created
     ObjectData.CreatedBy = dr.CreatedBy
     ObjectData.CreatedBy_Name = dr.CreatedBy_Name
-    ObjectData.CreatedBy_DisplayName = Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+    ObjectData.CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
     ObjectData.LastEdited = dr.LastEdited
     ObjectData.LastEditedBy = dr.LastEditedBy
     ObjectData.LastEditedBy_Name = dr.LastEditedBy_Name
-    ObjectData.LastEditedBy_DisplayName = Users.UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+    ObjectData.LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
     ObjectData.LastUsed = DateTime.Now
     ObjectData.Type = CType(dr.Type, Enums.DocumentType)
     ObjectData.TemplateId = dr.TemplateId
@@ -634,7 +634,7 @@ Partial Public Class Document
     ObjectData.PublishedBy_Name = dr.PublishedBy_Name
     ' This is a fourth LoadById call per row, after the creator, last editor and publisher fields
     ' are set.
-    ObjectData.PublishedBy_DisplayName = Users.UserInformation.LoadById(Me.Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
+    ObjectData.PublishedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
 
     ObjectData.DefaultNameFormat = dr.DefaultNameFormat
     ObjectData.DisableMerge = dr.DisableMerge

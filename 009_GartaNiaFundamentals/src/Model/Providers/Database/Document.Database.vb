@@ -32,11 +32,11 @@ Namespace Model.Providers.Database
             ObjectData.Created = dr.Created
             ObjectData.CreatedBy = dr.CreatedBy
             ObjectData.CreatedBy_Name = dr.CreatedBy_Name
-            ObjectData.CreatedBy_DisplayName = UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+            ObjectData.CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
             ObjectData.LastEdited = dr.LastEdited
             ObjectData.LastEditedBy = dr.LastEditedBy
             ObjectData.LastEditedBy_Name = dr.LastEditedBy_Name
-            ObjectData.LastEditedBy_DisplayName = UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+            ObjectData.LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
             ' LastUsed is the moment of loading, not a stored value. Loading the same document
             ' twice gives two different times.
             ObjectData.LastUsed = Date.Now
@@ -48,7 +48,7 @@ Namespace Model.Providers.Database
             ObjectData.Published = dr.Published
             ObjectData.PublishedBy = dr.PublishedBy
             ObjectData.PublishedBy_Name = dr.PublishedBy_Name
-            ObjectData.PublishedBy_DisplayName = UserInformation.LoadById(Me.Provider, dr.PublishedBy,
+            ObjectData.PublishedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.PublishedBy,
                     dr.PublishedBy_Name).DisplayName
             ' IsOffline is stored as a number. Any nonzero value, not just 1, counts as offline.
             ObjectData.IsOffline = dr.IsOffline <> 0
@@ -60,13 +60,13 @@ Namespace Model.Providers.Database
             ObjectData.DeletedRefNodeType = CType(dr.DeletedNodeType, Enums.NodeType)
             ' DeletedBy holds the whole user object and is looked up with an empty name, unlike
             ' the other user lookups, which pass the name column.
-            ObjectData.DeletedBy = UserInformation.LoadById(Me.Provider, dr.DeletedBy, "")
+            ObjectData.DeletedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.DeletedBy, "")
 
             ObjectData.Properties_LastEdited = dr.Properties_LastEdited
             ObjectData.Properties_LastEditedBy = dr.Properties_LastEditedBy
             ObjectData.Properties_LastEditedBy_Name = dr.Properties_LastEditedBy_Name
             ObjectData.Properties_LastEditedBy_DisplayName =
-                UserInformation.LoadById(Me.Provider, dr.Properties_LastEditedBy, dr.Properties_LastEditedBy_Name).DisplayName
+                GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.Properties_LastEditedBy, dr.Properties_LastEditedBy_Name).DisplayName
 
             ObjectData.Link = dr.Link
             ObjectData.LinkType = CType(dr.LinkType, LinkType)
@@ -105,12 +105,12 @@ Namespace Model.Providers.Database
                 .CreatedBy = dr.CreatedBy
                 .CreatedBy_Name = dr.CreatedBy_Name
                 .CreatedBy_DisplayName =
-                    UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+                    GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
                 .LastEdited = dr.LastEdited
                 .LastEditedBy = dr.LastEditedBy
                 .LastEditedBy_Name = dr.LastEditedBy_Name
                 .LastEditedBy_DisplayName =
-                    UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+                    GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
                 .LastUsed = Date.Now
 
                 .Type = CType(dr.Type, DocumentType)
@@ -121,7 +121,7 @@ Namespace Model.Providers.Database
                 .PublishedBy = dr.PublishedBy
                 .PublishedBy_Name = dr.PublishedBy_Name
                 .PublishedBy_DisplayName =
-                    UserInformation.LoadById(Me.Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
+                    GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
                 .IsOffline = dr.IsOffline <> 0
                 .Status = dr.Status
                 .ReadOnlyExtension = dr.ReadOnlyExtension
@@ -129,12 +129,12 @@ Namespace Model.Providers.Database
                 .DeletedById = dr.DeletedBy
                 .DeletedRefNodeId = dr.DeletedRefNodeId
                 .DeletedRefNodeType = CType(dr.DeletedNodeType, Enums.NodeType)
-                .DeletedBy = UserInformation.LoadById(Me.Provider, dr.DeletedBy, "")
+                .DeletedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.DeletedBy, "")
 
                 .Properties_LastEdited = dr.Properties_LastEdited
                 .Properties_LastEditedBy = dr.Properties_LastEditedBy
                 .Properties_LastEditedBy_Name = dr.Properties_LastEditedBy_Name
-                .Properties_LastEditedBy_DisplayName = UserInformation.LoadById(Me.Provider, dr.Properties_LastEditedBy, dr.Properties_LastEditedBy_Name).DisplayName
+                .Properties_LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.Properties_LastEditedBy, dr.Properties_LastEditedBy_Name).DisplayName
 
                 .Link = dr.Link
                 .LinkType = CType(dr.LinkType, LinkType)
@@ -151,7 +151,7 @@ Namespace Model.Providers.Database
                         .Created = dr.vCreated
                         .CreatedById = dr.vCreatedBy
                         .CreatedByName = dr.vCreatedBy_Name
-                        .CreatedBy = UserInformation.LoadById(Me.Provider, dr.vCreatedBy, dr.vCreatedBy_Name)
+                        .CreatedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.vCreatedBy, dr.vCreatedBy_Name)
                         ' The version's DocumentId is read from RefDocumentId, not from the
                         ' DocumentId column used for the document itself.
                         .DocumentId = dr.RefDocumentId
@@ -201,11 +201,11 @@ Namespace Model.Providers.Database
                 .Created = dr.Created
                 .CreatedBy = dr.CreatedBy
                 .CreatedBy_Name = dr.CreatedBy_Name
-                .CreatedBy_DisplayName = UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+                .CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
                 .LastEdited = dr.LastEdited
                 .LastEditedBy = dr.LastEditedBy
                 .LastEditedBy_Name = dr.LastEditedBy_Name
-                .LastEditedBy_DisplayName = UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+                .LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
                 .LastUsed = Date.Now
 
                 .Type = CType(dr.Type, DocumentType)
@@ -215,7 +215,7 @@ Namespace Model.Providers.Database
                 .Published = dr.Published
                 .PublishedBy = dr.PublishedBy
                 .PublishedBy_Name = dr.PublishedBy_Name
-                .PublishedBy_DisplayName = UserInformation.LoadById(Me.Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
+                .PublishedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
                 .IsOffline = dr.IsOffline <> 0
                 .Status = dr.Status
                 .ReadOnlyExtension = dr.ReadOnlyExtension
@@ -223,12 +223,12 @@ Namespace Model.Providers.Database
                 .DeletedById = dr.DeletedBy
                 .DeletedRefNodeId = dr.DeletedRefNodeId
                 .DeletedRefNodeType = CType(dr.DeletedNodeType, Enums.NodeType)
-                .DeletedBy = UserInformation.LoadById(Me.Provider, dr.DeletedBy, "")
+                .DeletedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.DeletedBy, "")
 
                 .Properties_LastEdited = dr.Properties_LastEdited
                 .Properties_LastEditedBy = dr.Properties_LastEditedBy
                 .Properties_LastEditedBy_Name = dr.Properties_LastEditedBy_Name
-                .Properties_LastEditedBy_DisplayName = UserInformation.LoadById(Me.Provider, dr.Properties_LastEditedBy, dr.Properties_LastEditedBy_Name).DisplayName
+                .Properties_LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.Properties_LastEditedBy, dr.Properties_LastEditedBy_Name).DisplayName
 
                 .DocumentStoreName = dr.DocumentStoreName
                 ' The same version rule applies here: a positive DocumentVersionId is needed
@@ -242,7 +242,7 @@ Namespace Model.Providers.Database
                         .Created = dr.vCreated
                         .CreatedById = dr.vCreatedBy
                         .CreatedByName = dr.vCreatedBy_Name
-                        .CreatedBy = UserInformation.LoadById(Me.Provider, dr.vCreatedBy, dr.vCreatedBy_Name)
+                        .CreatedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.vCreatedBy, dr.vCreatedBy_Name)
                         .DocumentId = dr.RefDocumentId
                         .MajorVersion = dr.MajorVersion
                         .MinorVersion = dr.MinorVersion
@@ -302,7 +302,7 @@ Namespace Model.Providers.Database
                 .Properties_LastEdited = dr.Properties_LastEdited
                 .Properties_LastEditedBy = dr.Properties_LastEditedBy
                 .Properties_LastEditedBy_Name = dr.Properties_LastEditedBy_Name
-                .Properties_LastEditedBy_DisplayName = UserInformation.LoadById(Me.Provider, dr.Properties_LastEditedBy, dr.Properties_LastEditedBy_Name).DisplayName
+                .Properties_LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.Properties_LastEditedBy, dr.Properties_LastEditedBy_Name).DisplayName
             End With
 
         End Sub

@@ -155,11 +155,11 @@ Namespace Model.Providers.Database
 			Try
 				con.Open()
 				cmd.ExecuteNonQuery()
-				entryDataId = Convert.ToInt32(cmd.Parameters("@EntryDataId").Value)
+				entryDataId = System.Convert.ToInt32(cmd.Parameters("@EntryDataId").Value)
 
 				' LogEntryId can come back as DBNull. logEntryId then stays 0.
 				If Not cmd.Parameters("@LogEntryId").Value Is DBNull.Value Then
-					logEntryId = Convert.ToInt32(cmd.Parameters("@LogEntryId").Value)
+					logEntryId = System.Convert.ToInt32(cmd.Parameters("@LogEntryId").Value)
 				End If
 			Catch ex As Exception
 				' The original exception is kept as the inner exception. Its message is copied to

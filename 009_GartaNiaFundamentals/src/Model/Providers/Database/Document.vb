@@ -132,7 +132,7 @@ Namespace Model.Providers.Database
       Throw New NotImplementedException()
     End Function
 
-    Public Overrides Function CreateDocumentFromUploadedFile(ByRef document As Fundamentals.Model.Document, uploadFileName As String, createDocumentPrerequisites As Fundamentals.Enums.CreateDocumentPrerequisites, cultureName As String, createType As Enums.CreateDocumentType, importToMailList As Boolean, ownCreatedDate As Boolean, customVersionMinor As Integer, customVersionMajor As Integer, resizeImage As Boolean, ByRef feedBackMessages As String, copyPartsToParentFile As Part.Part.CopyPartsFromDocumentToParentFile, notUpdateMRU As Boolean, notDeleteSourceFile As Boolean) As Fundamentals.Model.Document
+    Public Overrides Function CreateDocumentFromUploadedFile(ByRef document As Fundamentals.Model.Document, uploadFileName As String, createDocumentPrerequisites As Fundamentals.Enums.CreateDocumentPrerequisites, cultureName As String, createType As Enums.CreateDocumentType, importToMailList As Boolean, ownCreatedDate As Boolean, customVersionMinor As Integer, customVersionMajor As Integer, resizeImage As Boolean, ByRef feedBackMessages As String, copyPartsToParentFile As GartaNia.Fundamentals.Model.Part.Part.CopyPartsFromDocumentToParentFile, notUpdateMRU As Boolean, notDeleteSourceFile As Boolean) As Fundamentals.Model.Document
       Throw New NotImplementedException()
     End Function
 
@@ -148,7 +148,7 @@ Namespace Model.Providers.Database
       Throw New NotImplementedException()
     End Function
 
-    Public Overrides Function CreateDocumentFromTemplate(document As Fundamentals.Model.Document, address As GartaNia.Fundamentals.Model.Users.Address, emailAddress As GartaNia.Fundamentals.Model.Users.EmailAddress, phone As GartaNia.Fundamentals.Model.Users.Phone, recordId As Integer, tableId As Fundamentals.Enums.TableId, cultureName As String, userTemplate As String, copyPartsToParentFile As Part.Part.CopyPartsFromDocumentToParentFile) As Fundamentals.Model.Document
+    Public Overrides Function CreateDocumentFromTemplate(document As Fundamentals.Model.Document, address As GartaNia.Fundamentals.Model.Users.Address, emailAddress As GartaNia.Fundamentals.Model.Users.EmailAddress, phone As GartaNia.Fundamentals.Model.Users.Phone, recordId As Integer, tableId As Fundamentals.Enums.TableId, cultureName As String, userTemplate As String, copyPartsToParentFile As GartaNia.Fundamentals.Model.Part.Part.CopyPartsFromDocumentToParentFile) As Fundamentals.Model.Document
       Throw New NotImplementedException()
     End Function
 

@@ -33,7 +33,7 @@ Namespace Model.Providers.Database
 		''' Results are keyed by FolderType, so the procedure is expected to return at most one row
 		''' per folder type.
 		''' </summary>
-		Public Overrides Function LoadFolders() As GartaNiaDictionary(Of Notification.DocumentFlowFolder.FolderTypes, GartaNia.Fundamentals.Model.Notification.DocumentFlowFolder)
+		Public Overrides Function LoadFolders() As GartaNiaDictionary(Of GartaNia.Fundamentals.Model.Notification.DocumentFlowFolder.FolderTypes, GartaNia.Fundamentals.Model.Notification.DocumentFlowFolder)
 			Dim objectDataList As New GartaNiaDictionary(Of Notification.DocumentFlowFolder.FolderTypes, Notification.DocumentFlowFolder)
 			Dim objectData As Notification.DocumentFlowFolder
 			Dim dr As DocumentFlowFolder_LoadFolders
@@ -96,7 +96,7 @@ Namespace Model.Providers.Database
 		''' <summary>
 		''' Passes the folder type as its integer value alongside the user id.
 		''' </summary>
-		Private Function DocumentFlowFolder_LoadFolders_DR(ByVal documentFlowFolderType As Notification.DocumentFlowFolder.FolderTypes) As SqlClient.SqlDataReader
+		Private Function DocumentFlowFolder_LoadFolders_DR(ByVal documentFlowFolderType As GartaNia.Fundamentals.Model.Notification.DocumentFlowFolder.FolderTypes) As SqlClient.SqlDataReader
 			Dim conn As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
 			Dim cmd As New SqlClient.SqlCommand("DocumentFlowFolder_LoadFolders", conn)
 

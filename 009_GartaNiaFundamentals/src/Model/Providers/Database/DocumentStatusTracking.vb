@@ -83,7 +83,7 @@ Namespace Model.Providers.Database
 			' Passes both the user id and the name stored in the row to UserInformation.LoadById.
 			' What is kept is the DisplayName of the returned object, not the raw ChangedBy_Name
 			' column. This runs once for every row.
-			objectData.ChangedBy_Name = Users.UserInformation.LoadById(Me.Provider, dr.ChangedBy, dr.ChangedBy_Name).DisplayName
+			objectData.ChangedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.ChangedBy, dr.ChangedBy_Name).DisplayName
 
 		End Sub
 

@@ -67,8 +67,8 @@ Namespace Model.Providers.Database
             ObjectData.Created = dr.Created
             ObjectData.CreatedById = dr.CreatedBy
             ObjectData.CreatedByName = dr.CreatedBy_Name
-            ObjectData.CreatedBy = UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name)
-            ObjectData.CreatedBy_DisplayName = UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+            ObjectData.CreatedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name)
+            ObjectData.CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
             ObjectData.DocumentId = dr.RefDocumentId
             ObjectData.MajorVersion = dr.MajorVersion
             ObjectData.MinorVersion = dr.MinorVersion
@@ -445,8 +445,8 @@ Namespace Model.Providers.Database
             ObjectData.Created = dr.Created
             ObjectData.CreatedById = dr.CreatedBy
             ObjectData.CreatedByName = dr.CreatedBy_Name
-            ObjectData.CreatedBy = UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name)
-            ObjectData.CreatedBy_DisplayName = UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+            ObjectData.CreatedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name)
+            ObjectData.CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
             ObjectData.DocumentId = dr.RefDocumentId
             ObjectData.MajorVersion = dr.MajorVersion
             ObjectData.MinorVersion = dr.MinorVersion
@@ -792,8 +792,8 @@ Namespace Model.Providers.Database
             ObjectData.Created = dr.Created
             ObjectData.CreatedById = dr.CreatedBy
             ObjectData.CreatedByName = dr.CreatedBy_Name
-            ObjectData.CreatedBy = UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name)
-            ObjectData.CreatedBy_DisplayName = UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+            ObjectData.CreatedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name)
+            ObjectData.CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
             ObjectData.DocumentId = dr.RefDocumentId
             ObjectData.MajorVersion = dr.MajorVersion
             ObjectData.MinorVersion = dr.MinorVersion
@@ -1099,8 +1099,8 @@ Namespace Model.Providers.Database
             ObjectData.Created = dr.Created
             ObjectData.CreatedById = dr.CreatedBy
             ObjectData.CreatedByName = dr.CreatedBy_Name
-            ObjectData.CreatedBy = UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name)
-            ObjectData.CreatedBy_DisplayName = UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+            ObjectData.CreatedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name)
+            ObjectData.CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
             ObjectData.DocumentId = dr.RefDocumentId
             ObjectData.MajorVersion = dr.MajorVersion
             ObjectData.MinorVersion = dr.MinorVersion
@@ -1410,8 +1410,8 @@ Namespace Model.Providers.Database
             ObjectData.Created = dr.CreatedTime
             ObjectData.CreatedById = dr.CreatedBy
             ObjectData.CreatedByName = dr.CreatedBy_Name
-            ObjectData.CreatedBy = UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name)
-            ObjectData.CreatedBy_DisplayName = UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+            ObjectData.CreatedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name)
+            ObjectData.CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
             ObjectData.DocumentId = dr.RefDocumentId
             ObjectData.MajorVersion = dr.MajorVersion
             ObjectData.MinorVersion = dr.MinorVersion

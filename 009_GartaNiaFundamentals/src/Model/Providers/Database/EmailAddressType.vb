@@ -163,7 +163,7 @@ Namespace Model.Providers.Database
 
 				' Failures surface as exceptions, not as a return code. When this line is reached,
 				' the initial 0 is always replaced by the procedure's value.
-				returnValue = Convert.ToInt32(SqlCommand.Parameters("@ReturnId").Value)
+				returnValue = System.Convert.ToInt32(SqlCommand.Parameters("@ReturnId").Value)
 			Finally
 				' Closing in Finally releases the connection even when Open or ExecuteNonQuery
 				' throws.

@@ -432,14 +432,14 @@ Public Class ExternalPublishedElement
 			' This makes one UserInformation lookup per row for the editor, and another below for
 			' the publisher. A list of 200 rows therefore makes 400 lookups, all while the reader
 			' and its connection stay open.
-			.LastEditedBy_DisplayName = UserInformation.LoadById(Me.Provider, dr.LastEditedBy, "").DisplayName
+			.LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.LastEditedBy, "").DisplayName
 			' VB string literals have no escape sequences, so "\\" here is two backslashes, and
 			' each doubled backslash in the stored location becomes one. For example,
 			' "Root\\Sales\\Q1" becomes "Root\Sales\Q1". Four in a row become two, since replaced
 			' pairs are not rescanned.
 			.Location = dr.GartaNiaLocation.Replace("\\", "\")
 			.ExternalPublishSiteName = dr.Name
-			.PublishedByName = UserInformation.LoadById(Me.Provider, dr.PublishedBy, "").DisplayName
+			.PublishedByName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.PublishedBy, "").DisplayName
 			.DocumentStatusId = dr.DocumentStatusId
 			' CType to an enum does no range check. An integer with no matching OutlookItemKind
 			' member is kept as it is.
@@ -469,7 +469,7 @@ Public Class ExternalPublishedElement
 			.PublishedBy = dr.PublishedBy
 			' One UserInformation lookup is made per row while the reader is still open. The
 			' publisher's display name comes from that lookup.
-			.PublishedByName = UserInformation.LoadById(Me.Provider, dr.PublishedBy, "").DisplayName
+			.PublishedByName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.PublishedBy, "").DisplayName
 			.ExternalPublishSiteName = dr.ExternalPublishSiteName
 			.PublishedAsPdf = dr.PublishedAsPdf
 

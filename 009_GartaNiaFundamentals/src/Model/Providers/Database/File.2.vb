@@ -173,10 +173,10 @@ Namespace Model.Providers.Database
             sqlConnection.Close()
 
             If sqlCommand.Parameters("@EntryDataId").Value IsNot DBNull.Value Then
-                entryDataId = Convert.ToInt32(sqlCommand.Parameters("@EntryDataId").Value)
+                entryDataId = System.Convert.ToInt32(sqlCommand.Parameters("@EntryDataId").Value)
             End If
             If sqlCommand.Parameters("@LogEntryId").Value IsNot DBNull.Value Then
-                logEntryId = Convert.ToInt32(sqlCommand.Parameters("@LogEntryId").Value)
+                logEntryId = System.Convert.ToInt32(sqlCommand.Parameters("@LogEntryId").Value)
             End If
             If sqlCommand.Parameters("@ReturnId").Value IsNot DBNull.Value Then
                 file.Id = CInt(sqlCommand.Parameters("@ReturnId").Value)
@@ -436,30 +436,30 @@ Namespace Model.Providers.Database
 
                 Dim newLastRollOuttedFileId As Integer = -1
                 If sqlCommand.Parameters("@LastRollOuttedFileId").Value IsNot DBNull.Value Then
-                    newLastRollOuttedFileId = Convert.ToInt32(sqlCommand.Parameters("@LastRollOuttedFileId").Value)
+                    newLastRollOuttedFileId = System.Convert.ToInt32(sqlCommand.Parameters("@LastRollOuttedFileId").Value)
                 End If
 
                 Dim countSuccess As Integer = 0
                 If sqlCommand.Parameters("@CountSuccess").Value IsNot DBNull.Value Then
-                    countSuccess = Convert.ToInt32(sqlCommand.Parameters("@CountSuccess").Value)
+                    countSuccess = System.Convert.ToInt32(sqlCommand.Parameters("@CountSuccess").Value)
                 End If
 
                 Dim countFailed As Integer = 0
                 If sqlCommand.Parameters("@CountFailed").Value IsNot DBNull.Value Then
-                    countFailed = Convert.ToInt32(sqlCommand.Parameters("@CountFailed").Value)
+                    countFailed = System.Convert.ToInt32(sqlCommand.Parameters("@CountFailed").Value)
                 End If
 
                 Dim totalCountExecuted As Integer = 0
                 If sqlCommand.Parameters("@TotalCountExecuted").Value IsNot DBNull.Value Then
-                    totalCountExecuted = Convert.ToInt32(sqlCommand.Parameters("@TotalCountExecuted").Value)
+                    totalCountExecuted = System.Convert.ToInt32(sqlCommand.Parameters("@TotalCountExecuted").Value)
                 End If
 
                 Dim totalCountIsWaiting As Integer = 0
                 If sqlCommand.Parameters("@TotalCountIsWaiting").Value IsNot DBNull.Value Then
-                    totalCountIsWaiting = Convert.ToInt32(sqlCommand.Parameters("@TotalCountIsWaiting").Value)
+                    totalCountIsWaiting = System.Convert.ToInt32(sqlCommand.Parameters("@TotalCountIsWaiting").Value)
                 End If
 
-                Dim resultOfWorkRollOutId As Integer = Convert.ToInt32(sqlCommand.Parameters("@ResultOfWorkRollOut").Value)
+                Dim resultOfWorkRollOutId As Integer = System.Convert.ToInt32(sqlCommand.Parameters("@ResultOfWorkRollOut").Value)
                 Dim resultOfWorkRollOut As Fundamentals.Model.DocumentsAndFiles.FileRolloutHistory.ResultOfWorkRollOut = Fundamentals.Model.DocumentsAndFiles.FileRolloutHistory.ResultOfWorkRollOut.None
                 ' A return value that is not a defined ResultOfWorkRollOut member is reported as
                 ' None rather than cast blindly.

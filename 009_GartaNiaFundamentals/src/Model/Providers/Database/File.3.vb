@@ -151,8 +151,8 @@ Namespace Model.Providers.Database
             ' Each user reference is resolved from its id and stored name. The display name and
             ' the user object come from separate LoadById calls, and the last editor and status
             ' changer follow the same pattern.
-            ObjectData.CreatedBy_DisplayName = UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
-            ObjectData.CreatedBy = UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name)
+            ObjectData.CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+            ObjectData.CreatedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name)
 
             ObjectData.RefNodeId = dr.RefNodeId
 
@@ -160,8 +160,8 @@ Namespace Model.Providers.Database
             ObjectData.LastEdited = dr.LastEdited
             ObjectData.LastEditedById = dr.LastEditedBy
             ObjectData.LastEditedBy_Name = dr.LastEditedBy_Name
-            ObjectData.LastEditedBy_DisplayName = UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
-            ObjectData.LastEditedBy = UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name)
+            ObjectData.LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+            ObjectData.LastEditedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name)
 
             ObjectData.CustomData = dr.CustomData
 
@@ -174,8 +174,8 @@ Namespace Model.Providers.Database
             ObjectData.StatusChanged = dr.StatusChanged
             ObjectData.StatusChangedById = dr.StatusChangedBy
             ObjectData.StatusChangedBy_Name = dr.StatusChangedBy_Name
-            ObjectData.StatusChangedBy_DisplayName = UserInformation.LoadById(Me.Provider, dr.StatusChangedBy, dr.StatusChangedBy_Name).DisplayName
-            ObjectData.StatusChangedBy = UserInformation.LoadById(Me.Provider, dr.StatusChangedBy, dr.StatusChangedBy_Name)
+            ObjectData.StatusChangedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.StatusChangedBy, dr.StatusChangedBy_Name).DisplayName
+            ObjectData.StatusChangedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.StatusChangedBy, dr.StatusChangedBy_Name)
 
             ObjectData.Locked = dr.Locked
             ObjectData.IsInFavourities = dr.IsInFavourities
@@ -204,7 +204,7 @@ Namespace Model.Providers.Database
         ''' Lists the current user's open files as tree nodes, built with the same mapping as
         ''' department files.
         ''' </summary>
-        Public Overrides Function LoadMyOpenFiles(ByVal numberOfFiles As Integer) As GartaNiaObjectList(Of Nodes.NodeBase)
+        Public Overrides Function LoadMyOpenFiles(ByVal numberOfFiles As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Nodes.NodeBase)
             Dim objectList As New GartaNiaObjectList(Of Nodes.NodeBase)
             Dim objectData As Nodes.File
             ' Starting at Nothing lets the Finally block skip Close when opening the reader throws
@@ -291,7 +291,7 @@ Namespace Model.Providers.Database
 #End Region
 
 #Region "Load Others Open Files"
-        Public Overrides Function LoadOthersOpenFiles() As GartaNiaObjectList(Of Nodes.NodeBase)
+        Public Overrides Function LoadOthersOpenFiles() As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Nodes.NodeBase)
             Dim objectList As New GartaNiaObjectList(Of Nodes.NodeBase)
             Dim objectData As Nodes.File
             Dim dr As File_LoadOthersOpenFiles = Nothing
@@ -372,7 +372,7 @@ Namespace Model.Providers.Database
         ''' Lists the files for one organisational unit as tree nodes, or an empty list if there are
         ''' none.
         ''' </summary>
-        Public Overrides Function LoadFilesByOrganizationalUnit(groupId As Integer) As GartaNiaObjectList(Of Nodes.NodeBase)
+        Public Overrides Function LoadFilesByOrganizationalUnit(groupId As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Nodes.NodeBase)
             Dim objectList As New GartaNiaObjectList(Of Nodes.NodeBase)
             Dim objectData As Nodes.File
             Dim dr As File_LoadFilesByOrganizationalUnit = Nothing
@@ -451,7 +451,7 @@ Namespace Model.Providers.Database
         ''' <summary>
         ''' Lists up to the requested number of department files as tree nodes.
         ''' </summary>
-        Public Overrides Function LoadDepartmentFiles(numberOfFiles As Integer) As GartaNiaObjectList(Of Nodes.NodeBase)
+        Public Overrides Function LoadDepartmentFiles(numberOfFiles As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Nodes.NodeBase)
             Dim objectList As New GartaNiaObjectList(Of Nodes.NodeBase)
             Dim objectData As Nodes.File
             Dim dr As File_LoadDepartmentFiles = Nothing
@@ -654,9 +654,9 @@ Namespace Model.Providers.Database
         ''' <summary>
         ''' Returns one Note per relation row for the file, or an empty list if the file has none.
         ''' </summary>
-        Public Overrides Function LoadNoteIdByPACFileId(fileId As Integer) As GartaNiaObjectList(Of Note)
+        Public Overrides Function LoadNoteIdByPACFileId(fileId As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Note)
             Dim objectList As New GartaNiaObjectList(Of Note)
-            Dim objectData As Note
+            Dim objectData As GartaNia.Fundamentals.Model.Note
             Dim dr As NoteByPACFileIdLoad = Nothing
             Try
                 dr = New NoteByPACFileIdLoad(NoteByPACFileIdLoad_DR(fileId))

@@ -60,14 +60,14 @@ Namespace Model.Providers.Database
       ObjectData.CreatedBy_Name = dr.CreatedBy_Name
       ' The user id and stored name are passed together to LoadById, so the loaded user can be
       ' built from the name carried in the row.
-      ObjectData.CreatedBy_DisplayName = UserInformation.LoadById(provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
-      ObjectData.CreatedBy = UserInformation.LoadById(provider, dr.CreatedBy, dr.CreatedBy_Name)
+      ObjectData.CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+      ObjectData.CreatedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(provider, dr.CreatedBy, dr.CreatedBy_Name)
       ObjectData.RefNodeId = dr.RefNodeId
       ObjectData.LastEdited = dr.LastEdited
       ObjectData.LastEditedById = dr.LastEditedBy
       ObjectData.LastEditedBy_Name = dr.LastEditedBy_Name
-      ObjectData.LastEditedBy_DisplayName = UserInformation.LoadById(provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
-      ObjectData.LastEditedBy = UserInformation.LoadById(provider, dr.LastEditedBy, dr.LastEditedBy_Name)
+      ObjectData.LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+      ObjectData.LastEditedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(provider, dr.LastEditedBy, dr.LastEditedBy_Name)
       ObjectData.CustomData = dr.CustomData
       ' Summary and Description are both filled from the same Description column. Changing one
       ' source changes both.
@@ -78,8 +78,8 @@ Namespace Model.Providers.Database
       ObjectData.StatusChanged = dr.StatusChanged
       ObjectData.StatusChangedById = dr.StatusChangedBy
       ObjectData.StatusChangedBy_Name = dr.StatusChangedBy_Name
-      ObjectData.StatusChangedBy_DisplayName = UserInformation.LoadById(provider, dr.StatusChangedBy, dr.StatusChangedBy_Name).DisplayName
-      ObjectData.StatusChangedBy = UserInformation.LoadById(provider, dr.StatusChangedBy, dr.StatusChangedBy_Name)
+      ObjectData.StatusChangedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(provider, dr.StatusChangedBy, dr.StatusChangedBy_Name).DisplayName
+      ObjectData.StatusChangedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(provider, dr.StatusChangedBy, dr.StatusChangedBy_Name)
       ObjectData.ColumnView = dr.ColumnView
       ObjectData.AutomaticDiscardingCodeId = dr.AutomaticDiscardingCodeId
       ObjectData.IdentityContactId = dr.IdentityContactId
@@ -99,7 +99,7 @@ Namespace Model.Providers.Database
 
 #Region "Methods"
 
-    Public Overrides Function GetPathToZIP(nodeID As Integer, nodeType As NodeType, Optional includeEmptyFolders As Boolean = False) As GeneralZIP.ZipNode
+    Public Overrides Function GetPathToZIP(nodeID As Integer, nodeType As NodeType, Optional includeEmptyFolders As Boolean = False) As Model.GeneralZIP.ZipNode
     End Function
 
 #End Region
@@ -188,14 +188,14 @@ Namespace Model.Providers.Database
       ObjectData.CreatedBy_Name = dr.CreatedBy_Name
       ' The creator is resolved from the id and stored name in the row, the same way as in the
       ' other fills.
-      ObjectData.CreatedBy_DisplayName = UserInformation.LoadById(provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
-      ObjectData.CreatedBy = UserInformation.LoadById(provider, dr.CreatedBy, dr.CreatedBy_Name)
+      ObjectData.CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+      ObjectData.CreatedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(provider, dr.CreatedBy, dr.CreatedBy_Name)
       ObjectData.RefNodeId = dr.RefNodeId
       ObjectData.LastEdited = dr.LastEdited
       ObjectData.LastEditedById = dr.LastEditedBy
       ObjectData.LastEditedBy_Name = dr.LastEditedBy_Name
-      ObjectData.LastEditedBy_DisplayName = UserInformation.LoadById(provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
-      ObjectData.LastEditedBy = UserInformation.LoadById(provider, dr.LastEditedBy, dr.LastEditedBy_Name)
+      ObjectData.LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+      ObjectData.LastEditedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(provider, dr.LastEditedBy, dr.LastEditedBy_Name)
       ObjectData.CustomData = dr.CustomData
       ' Summary mirrors Description here too, both from the Description column.
       ObjectData.Summary = dr.Description
@@ -205,8 +205,8 @@ Namespace Model.Providers.Database
       ObjectData.StatusChanged = dr.StatusChanged
       ObjectData.StatusChangedById = dr.StatusChangedBy
       ObjectData.StatusChangedBy_Name = dr.StatusChangedBy_Name
-      ObjectData.StatusChangedBy_DisplayName = UserInformation.LoadById(provider, dr.StatusChangedBy, dr.StatusChangedBy_Name).DisplayName
-      ObjectData.StatusChangedBy = UserInformation.LoadById(provider, dr.StatusChangedBy, dr.StatusChangedBy_Name)
+      ObjectData.StatusChangedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(provider, dr.StatusChangedBy, dr.StatusChangedBy_Name).DisplayName
+      ObjectData.StatusChangedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(provider, dr.StatusChangedBy, dr.StatusChangedBy_Name)
       ObjectData.ColumnView = dr.ColumnView
       ObjectData.IdentityType = dr.IdentityType
       ObjectData.IdentityValue = dr.identityValue
@@ -311,7 +311,7 @@ Namespace Model.Providers.Database
       ObjectData.CreatedBy_Name = dr.CreatedBy_Name
       ' The user object is loaded once and its DisplayName reused on the next line. That line
       ' reads ObjectData.CreatedBy, so this assignment must stay above it.
-      ObjectData.CreatedBy = UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name)
+      ObjectData.CreatedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name)
       ObjectData.CreatedBy_DisplayName = ObjectData.CreatedBy.DisplayName
       ObjectData.RefNodeId = dr.RefNodeId
       ObjectData.LastEdited = dr.LastEdited
@@ -319,7 +319,7 @@ Namespace Model.Providers.Database
       ObjectData.LastEditedBy_Name = dr.LastEditedBy_Name
       ' LastEditedBy must be assigned before LastEditedBy_DisplayName, which reads it back from
       ' ObjectData.
-      ObjectData.LastEditedBy = UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name)
+      ObjectData.LastEditedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name)
       ObjectData.LastEditedBy_DisplayName = ObjectData.LastEditedBy.DisplayName
       ObjectData.CustomData = dr.CustomData
       ObjectData.Summary = dr.Description
@@ -333,7 +333,7 @@ Namespace Model.Providers.Database
       ObjectData.StatusChangedBy_Name = dr.StatusChangedBy_Name
       ' StatusChangedBy must be assigned before StatusChangedBy_DisplayName, which reads it back
       ' from ObjectData.
-      ObjectData.StatusChangedBy = UserInformation.LoadById(Me.Provider, dr.StatusChangedBy, dr.StatusChangedBy_Name)
+      ObjectData.StatusChangedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.StatusChangedBy, dr.StatusChangedBy_Name)
       ObjectData.StatusChangedBy_DisplayName = ObjectData.StatusChangedBy.DisplayName
       ObjectData.SynchronizeIdentifier = dr.SynchronizeIdentifier
       ObjectData.SynchronizeSource = dr.SynchronizeSource

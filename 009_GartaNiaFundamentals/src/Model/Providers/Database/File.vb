@@ -19,355 +19,6 @@ Namespace Model.Providers.Database
                         MyBase.New(provider)
                 End Sub
 
-                ''' <summary>
-                ''' This sub class TypeHelper is an type abstraction layer and reorders the arguments and provides intellisense for the arguments. Intellisense is only used if the project
-                ''' does not define Option Strict on
-                ''' </summary>
-                ''' <remarks></remarks>
-                Private Class FileLoadById
-
-                        Inherits Provider.TypeHelper
-
-                        Public Sub New(ByVal sqlReader As SqlDataReader)
-                                MyBase.New(sqlReader)
-                        End Sub
-
-                        Public ReadOnly Property FileID() As Integer
-                                Get
-                                        Return Me.GetInt32(0)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property Title() As String
-                                Get
-                                        Return Me.GetString(1)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property OUId() As Integer
-                                Get
-                                        Return Me.GetInt32(2)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property RefFileId() As Integer
-                                Get
-                                        Return Me.GetInt32(3)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property Sort() As Integer
-                                Get
-                                        Return Me.GetInt32(4)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property GUID() As String
-                                Get
-                                        Return Me.GetString(5)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property Type() As Integer
-                                Get
-                                        Return Me.GetInt32(6)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property NodeType() As Integer
-                                Get
-                                        Return Me.GetInt32(7)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property Created() As DateTime?
-                                Get
-                                        Return Me.GetNullableDateTime(8)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property CreatedBy() As Integer
-                                Get
-                                        Return Me.GetInt32(9)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property CreatedBy_Name As String
-                                Get
-                                        Return Me.GetString(10)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property RefNodeId() As Integer
-                                Get
-                                        Return Me.GetInt32(11)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property LastEdited() As DateTime?
-                                Get
-                                        Return Me.GetNullableDateTime(12)
-                                End Get
-                        End Property
-
-
-                        Public ReadOnly Property LastEditedBy() As Integer
-                                Get
-                                        Return Me.GetInt32(13)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property LastEditedBy_Name As String
-                                Get
-                                        Return Me.GetString(14)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property CustomData() As String
-                                Get
-                                        Return Me.GetString(15)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property NearestOUName() As String
-                                Get
-                                        Return Me.GetString(16)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property Description() As String
-                                Get
-                                        Return Me.GetString(17)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property Number() As String
-                                Get
-                                        Return Me.GetString(18)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property DocumentCount() As Integer
-                                Get
-                                        Return Me.GetInt32(19)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property FirstLevelDocumentCount() As Integer
-                                Get
-                                        Return Me.GetInt32(20)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property IsOffline() As Integer
-                                Get
-                                        Return Me.GetInt32(21)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property FullOffline() As Integer
-                                Get
-                                        Return Me.GetInt32(22)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property Status() As Integer
-                                Get
-                                        Return Me.GetInt32(23)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property StatusChanged() As DateTime?
-                                Get
-                                        Return Me.GetNullableDateTime(24)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property StatusChangedBy() As Integer
-                                Get
-                                        Return Me.GetInt32(25)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property StatusChangedBy_Name As String
-                                Get
-                                        Return Me.GetString(26)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property SynchronizeIdentifier() As String
-                                Get
-                                        Return Me.GetString(27)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property SynchronizeSource() As Integer
-                                Get
-                                        Return Me.GetInt32(28)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property ColumnView() As Integer
-                                Get
-                                        Return Me.GetInt32(29)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property HasShortcut() As Boolean
-                                Get
-                                        ' The column is read as an Int32 and widened to Boolean by
-                                        ' the language, so any nonzero value becomes True and only
-                                        ' 0 becomes False.
-                                        Return Me.GetInt32(30)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property ArchivingAction() As String
-                                Get
-                                        Return Me.GetString(31)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property HasWebPage() As Boolean
-                                Get
-                                        Return Me.GetBoolean(32)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property AutomaticDiscardingCodeId() As Integer
-                                Get
-                                        Return Me.GetInt32(33)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property AutomaticDiscardingState() As Integer
-                                Get
-                                        Return Me.GetInt32(34)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property AutomaticDiscardedDate() As DateTime?
-                                Get
-                                        Return Me.GetNullableDateTime(35)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property TreeNodeFont() As String
-                                Get
-                                        Return Me.GetString(36)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property PermissionRootRecordId() As Integer
-                                Get
-                                        Return Me.GetInt32(37)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property PermissionRootTableId() As Integer
-                                Get
-                                        Return Me.GetInt32(38)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property PermissionsDisconnected() As Boolean
-                                Get
-                                        Return Me.GetBoolean(39)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property JournalDate() As DateTime?
-                                Get
-                                        Return Me.GetNullableDateTime(40)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property FinishDate() As DateTime?
-                                Get
-                                        Return Me.GetNullableDateTime(41)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property IdentityType() As Integer
-                                Get
-                                        Return Me.GetInt32(42)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property identityValue() As String
-                                Get
-                                        Return Me.GetString(43)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property IdentityContactId() As Integer
-                                Get
-                                        Return Me.GetInt32(44)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property Localization() As String
-                                Get
-                                        Return Me.GetString(45)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property PublicAccess() As Integer
-                                Get
-                                        Return Me.GetInt32(46)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property PACReferenceId() As Integer
-                                Get
-                                        Return Me.GetInt32(47)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property HasAgendaFolder() As Boolean
-                                Get
-                                        Return Me.GetBoolean(48)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property CurrencyId() As Integer
-                                Get
-                                        Return Me.GetInt32(49)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property Locked() As Integer
-                                Get
-                                        Return Me.GetInt32(50)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property PrimaryDepartment() As String
-                                Get
-                                        Return Me.GetString(51)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property LockDate() As DateTime?
-                                Get
-                                        Return Me.GetNullableDateTime(52)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property AutomaticDiscardingConflict() As Integer
-                                Get
-                                        Return Me.GetInt32(53)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property HasSubFiles() As Integer
-                                Get
-                                        Return Me.GetInt32(54)
-                                End Get
-                        End Property
-
-
-                End Class
 
                 Private ReadOnly Property DatabaseProvider() As Provider
                         Get
@@ -501,7 +152,7 @@ Namespace Model.Providers.Database
                                 ' closed, so this read must stay after dr.Close. Convert.ToBoolean
                                 ' throws on DBNull, so File_GetFilesByNumber must always assign
                                 ' @Output.
-                                isExists = Convert.ToBoolean(sqlCommand.Parameters("@Output").Value)
+                                isExists = System.Convert.ToBoolean(sqlCommand.Parameters("@Output").Value)
                         End Try
                         Return objectData
                 End Function
@@ -525,15 +176,15 @@ Namespace Model.Providers.Database
                         ObjectData.CreatedBy_Name = dr.CreatedBy_Name
                         ' Each user lookup is given both the id and the stored name, so the
                         ' display name can still come from the row when the id no longer resolves.
-                        ObjectData.CreatedBy_DisplayName = UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
-                        ObjectData.CreatedBy = UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name)
+                        ObjectData.CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+                        ObjectData.CreatedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name)
                         ObjectData.RefNodeId = dr.RefNodeId
 
                         ObjectData.LastEdited = dr.LastEdited
                         ObjectData.LastEditedById = dr.LastEditedBy
                         ObjectData.LastEditedBy_Name = dr.LastEditedBy_Name
-                        ObjectData.LastEditedBy_DisplayName = UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
-                        ObjectData.LastEditedBy = UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name)
+                        ObjectData.LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+                        ObjectData.LastEditedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name)
 
                         ObjectData.CustomData = dr.CustomData
 
@@ -545,8 +196,8 @@ Namespace Model.Providers.Database
                         ObjectData.StatusChanged = dr.StatusChanged
                         ObjectData.StatusChangedById = dr.StatusChangedBy
                         ObjectData.StatusChangedBy_Name = dr.StatusChangedBy_Name
-                        ObjectData.StatusChangedBy_DisplayName = UserInformation.LoadById(Provider, dr.StatusChangedBy, dr.StatusChangedBy_Name).DisplayName
-                        ObjectData.StatusChangedBy = UserInformation.LoadById(Provider, dr.StatusChangedBy, dr.StatusChangedBy_Name)
+                        ObjectData.StatusChangedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.StatusChangedBy, dr.StatusChangedBy_Name).DisplayName
+                        ObjectData.StatusChangedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.StatusChangedBy, dr.StatusChangedBy_Name)
 
                         ObjectData.ColumnView = dr.ColumnView
 
@@ -616,14 +267,14 @@ Namespace Model.Providers.Database
                                 .Created = dr.Created
                                 .CreatedById = dr.CreatedBy
                                 .CreatedBy_Name = dr.CreatedBy_Name
-                                .CreatedBy = UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name)
+                                .CreatedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name)
                                 .CreatedBy_DisplayName = .CreatedBy.DisplayName
                                 .RefNodeId = dr.RefNodeId
 
                                 .LastEdited = dr.LastEdited
                                 .LastEditedById = dr.LastEditedBy
                                 .LastEditedBy_Name = dr.LastEditedBy_Name
-                                .LastEditedBy = UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name)
+                                .LastEditedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name)
                                 .LastEditedBy_DisplayName = .LastEditedBy.DisplayName
 
                                 .CustomData = dr.CustomData
@@ -649,7 +300,7 @@ Namespace Model.Providers.Database
                                 .StatusChanged = dr.StatusChanged
                                 .StatusChangedById = dr.StatusChangedBy
                                 .StatusChangedBy_Name = dr.StatusChangedBy_Name
-                                .StatusChangedBy = UserInformation.LoadById(Provider, dr.StatusChangedBy, dr.StatusChangedBy_Name)
+                                .StatusChangedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.StatusChangedBy, dr.StatusChangedBy_Name)
                                 .StatusChangedBy_DisplayName = .StatusChangedBy.DisplayName
 
                                 .SynchronizeIdentifier = dr.SynchronizeIdentifier
@@ -1001,15 +652,15 @@ Namespace Model.Providers.Database
                         ObjectData.Created = dr.Created
                         ObjectData.CreatedById = dr.CreatedBy
                         ObjectData.CreatedBy_Name = dr.CreatedBy_Name
-                        ObjectData.CreatedBy_DisplayName = UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
-                        ObjectData.CreatedBy = UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name)
+                        ObjectData.CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+                        ObjectData.CreatedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name)
                         ObjectData.RefNodeId = dr.RefNodeId
 
                         ObjectData.LastEdited = dr.LastEdited
                         ObjectData.LastEditedById = dr.LastEditedBy
                         ObjectData.LastEditedBy_Name = dr.LastEditedBy_Name
-                        ObjectData.LastEditedBy_DisplayName = UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
-                        ObjectData.LastEditedBy = UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name)
+                        ObjectData.LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+                        ObjectData.LastEditedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name)
 
                         ObjectData.CustomData = dr.CustomData
 
@@ -1020,207 +671,12 @@ Namespace Model.Providers.Database
                         ObjectData.StatusChanged = dr.StatusChanged
                         ObjectData.StatusChangedById = dr.StatusChangedBy
                         ObjectData.StatusChangedBy_Name = dr.StatusChangedBy_Name
-                        ObjectData.StatusChangedBy_DisplayName = UserInformation.LoadById(Provider, dr.StatusChangedBy, dr.StatusChangedBy_Name).DisplayName
-                        ObjectData.StatusChangedBy = UserInformation.LoadById(Provider, dr.StatusChangedBy, dr.StatusChangedBy_Name)
+                        ObjectData.StatusChangedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.StatusChangedBy, dr.StatusChangedBy_Name).DisplayName
+                        ObjectData.StatusChangedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.StatusChangedBy, dr.StatusChangedBy_Name)
 
                         ObjectData.ColumnView = dr.ColumnView
                 End Sub
 
-                ''' <summary>
-                ''' Maps the File_LoadFilesByPartOfNumber row by position 0 to 29. The layout
-                ''' matches the first 30 columns of FileLoadById, and changing either procedure's
-                ''' column order breaks that mapping.
-                ''' </summary>
-                Private Class File_LoadFilesByPartOfNumber
-                        Inherits Provider.TypeHelper
-
-                        Public Sub New(ByVal sqlReader As SqlDataReader)
-                                MyBase.New(sqlReader)
-                        End Sub
-
-
-                        Public ReadOnly Property FileID As Integer
-                                Get
-                                        Return Me.GetInt32(0)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property Title As String
-                                Get
-                                        Return Me.GetString(1)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property OUId() As Integer
-                                Get
-                                        Return Me.GetInt32(2)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property RefFileId() As Integer
-                                Get
-                                        Return Me.GetInt32(3)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property Sort() As Integer
-                                Get
-                                        Return Me.GetInt32(4)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property GUID() As String
-                                Get
-                                        Return Me.GetString(5)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property Type() As Integer
-                                Get
-                                        Return Me.GetInt32(6)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property NodeType() As Integer
-                                Get
-                                        Return Me.GetInt32(7)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property Created() As DateTime?
-                                Get
-                                        Return Me.GetNullableDateTime(8)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property CreatedBy() As Integer
-                                Get
-                                        Return Me.GetInt32(9)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property CreatedBy_Name As String
-                                Get
-                                        Return Me.GetString(10)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property RefNodeId() As Integer
-                                Get
-                                        Return Me.GetInt32(11)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property LastEdited() As DateTime?
-                                Get
-                                        Return Me.GetNullableDateTime(12)
-                                End Get
-                        End Property
-
-
-                        Public ReadOnly Property LastEditedBy() As Integer
-                                Get
-                                        Return Me.GetInt32(13)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property LastEditedBy_Name As String
-                                Get
-                                        Return Me.GetString(14)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property CustomData() As String
-                                Get
-                                        Return Me.GetString(15)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property NearestOUName() As String
-                                Get
-                                        Return Me.GetString(16)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property Description() As String
-                                Get
-                                        Return Me.GetString(17)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property Number() As String
-                                Get
-                                        Return Me.GetString(18)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property DocumentCount() As Integer
-                                Get
-                                        Return Me.GetInt32(19)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property FirstLevelDocumentCount() As Integer
-                                Get
-                                        Return Me.GetInt32(20)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property IsOffline() As Integer
-                                Get
-                                        Return Me.GetInt32(21)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property FullOffline() As Integer
-                                Get
-                                        Return Me.GetInt32(22)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property Status() As Integer
-                                Get
-                                        Return Me.GetInt32(23)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property StatusChanged() As DateTime?
-                                Get
-                                        Return Me.GetNullableDateTime(24)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property StatusChangedBy() As Integer
-                                Get
-                                        Return Me.GetInt32(25)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property StatusChangedBy_Name As String
-                                Get
-                                        Return Me.GetString(26)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property SynchronizeIdentifier() As String
-                                Get
-                                        Return Me.GetString(27)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property SynchronizeSource() As Integer
-                                Get
-                                        Return Me.GetInt32(28)
-                                End Get
-                        End Property
-
-                        Public ReadOnly Property ColumnView() As Integer
-                                Get
-                                        Return Me.GetInt32(29)
-                                End Get
-                        End Property
-
-                End Class
 
                 ''' <summary>
                 ''' The caller owns the returned reader, and closing it also closes the connection.

@@ -257,7 +257,7 @@ Namespace Model.Providers.Database
             Try
                 dr = New Database.FileStatus.FileStatusLoadAvailableStatusList(FileStatusLoadAvailableStatusList_DR(fileStatusId, fileTypeId))
 
-                Dim useConditions As Boolean = Fundamentals.Model.Settings.GetDropDownValue(Model.Setting.SettingEnum.FileStatusSelectionsEvaluatedByCondition) = Setting.SettingDropDownItemNew.Yes
+                Dim useConditions As Boolean = Fundamentals.Model.Settings.GetDropDownValue(Model.Setting.SettingEnum.FileStatusSelectionsEvaluatedByCondition) = GartaNia.Fundamentals.Model.Setting.SettingDropDownItemNew.Yes
                 Dim file As Model.File = Nothing
                 Dim ce As ConditionEvaluator = Nothing
 

@@ -52,7 +52,7 @@ Namespace Model.Providers.Database
             objectData.Changed = dr.Changed
             objectData.ChangedById = dr.ChangedBy
             ' Runs one user lookup per row, passing the row's stored name along with the user id.
-            objectData.ChangedBy_Name = UserInformation.LoadById(Me.Provider, dr.ChangedBy, dr.ChangedBy_Name).DisplayName
+            objectData.ChangedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.ChangedBy, dr.ChangedBy_Name).DisplayName
         End Sub
 
         Private Function FileStatusTrackingLoadByFileId_DR(fileId As Integer) As SqlDataReader

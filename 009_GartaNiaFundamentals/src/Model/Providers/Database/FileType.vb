@@ -593,33 +593,33 @@ Namespace Model.Providers.Database
             ' "no cursor" apart from a real id through this value.
             Dim lastRollOuttedFileId As Integer = -1
             If Not cmd.Parameters("@LastRollOuttedFileId").Value Is DBNull.Value Then
-                lastRollOuttedFileId = Convert.ToInt32(cmd.Parameters("@LastRollOuttedFileId").Value)
+                lastRollOuttedFileId = System.Convert.ToInt32(cmd.Parameters("@LastRollOuttedFileId").Value)
             End If
 
             Dim countSuccess As Integer = 0
             If Not cmd.Parameters("@CountSuccess").Value Is DBNull.Value Then
-                countSuccess = Convert.ToInt32(cmd.Parameters("@CountSuccess").Value)
+                countSuccess = System.Convert.ToInt32(cmd.Parameters("@CountSuccess").Value)
             End If
 
             Dim countFailed As Integer = 0
             If Not cmd.Parameters("@CountFailed").Value Is DBNull.Value Then
-                countFailed = Convert.ToInt32(cmd.Parameters("@CountFailed").Value)
+                countFailed = System.Convert.ToInt32(cmd.Parameters("@CountFailed").Value)
             End If
 
             Dim rollOutCountTotalExecuted As Integer = 0
             If Not cmd.Parameters("@TotalCountExecuted").Value Is DBNull.Value Then
-                rollOutCountTotalExecuted = Convert.ToInt32(cmd.Parameters("@TotalCountExecuted").Value)
+                rollOutCountTotalExecuted = System.Convert.ToInt32(cmd.Parameters("@TotalCountExecuted").Value)
             End If
 
             Dim rollOutCountTotalIsWaiting As Integer = 0
             If Not cmd.Parameters("@TotalCountIsWaiting").Value Is DBNull.Value Then
-                rollOutCountTotalIsWaiting = Convert.ToInt32(cmd.Parameters("@TotalCountIsWaiting").Value)
+                rollOutCountTotalIsWaiting = System.Convert.ToInt32(cmd.Parameters("@TotalCountIsWaiting").Value)
             End If
 
             ' The procedure's return value is mapped onto ResultOfWorkRollOut only when it is a
             ' defined member. Any other integer leaves the result as None rather than an undefined
             ' enum value.
-            Dim ResultOfWorkRollOutValue As Integer = Convert.ToInt32(cmd.Parameters("@ResultOfWorkRollOut").Value)
+            Dim ResultOfWorkRollOutValue As Integer = System.Convert.ToInt32(cmd.Parameters("@ResultOfWorkRollOut").Value)
             Dim ResultOfWorkRollOutRes As GartaNia.Fundamentals.Model.DocumentsAndFiles.FileRolloutHistory.ResultOfWorkRollOut = GartaNia.Fundamentals.Model.DocumentsAndFiles.FileRolloutHistory.ResultOfWorkRollOut.None
             If [Enum].IsDefined(GetType(GartaNia.Fundamentals.Model.DocumentsAndFiles.FileRolloutHistory.ResultOfWorkRollOut), ResultOfWorkRollOutValue) Then
                 ResultOfWorkRollOutRes = ResultOfWorkRollOutValue
@@ -677,7 +677,7 @@ Namespace Model.Providers.Database
             End Try
 
             ' Undefined return codes collapse to None, matching RolloutColumnView.
-            Dim ResultOfWorkRollOutValue As Integer = Convert.ToInt32(cmd.Parameters("@ResultOfWorkRollOut").Value)
+            Dim ResultOfWorkRollOutValue As Integer = System.Convert.ToInt32(cmd.Parameters("@ResultOfWorkRollOut").Value)
             Dim ResultOfWorkRollOutRes As GartaNia.Fundamentals.Model.DocumentsAndFiles.FileRolloutHistory.ResultOfWorkRollOut = GartaNia.Fundamentals.Model.DocumentsAndFiles.FileRolloutHistory.ResultOfWorkRollOut.None
             If [Enum].IsDefined(GetType(GartaNia.Fundamentals.Model.DocumentsAndFiles.FileRolloutHistory.ResultOfWorkRollOut), ResultOfWorkRollOutValue) Then
                 ResultOfWorkRollOutRes = ResultOfWorkRollOutValue
@@ -686,13 +686,13 @@ Namespace Model.Providers.Database
             ' When the cursor comes back as DBNull it becomes -1.
             Dim lastRollOuttedFileId As Integer = -1
             If Not cmd.Parameters("@LastRollOuttedFileId").Value Is DBNull.Value Then
-                lastRollOuttedFileId = Convert.ToInt32(cmd.Parameters("@LastRollOuttedFileId").Value)
+                lastRollOuttedFileId = System.Convert.ToInt32(cmd.Parameters("@LastRollOuttedFileId").Value)
             End If
             If Not cmd.Parameters("@TotalCountExecuted").Value Is DBNull.Value Then
-                Convert.ToInt32(cmd.Parameters("@TotalCountExecuted").Value)
+                System.Convert.ToInt32(cmd.Parameters("@TotalCountExecuted").Value)
             End If
             If Not cmd.Parameters("@TotalCountIsWaiting").Value Is DBNull.Value Then
-                Convert.ToInt32(cmd.Parameters("@TotalCountIsWaiting").Value)
+                System.Convert.ToInt32(cmd.Parameters("@TotalCountIsWaiting").Value)
             End If
 
             ' Only the cursor and the mapped result code are passed on. The four count properties

@@ -93,11 +93,11 @@ Public Class FormData
         objectData.CreatedBy_Name = dr.CreatedBy_Name
         ' The display names are resolved through UserInformation, once for the creator and once
         ' for the last editor. The stored name is passed along with each id.
-        objectData.CreatedBy_DisplayName = Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+        objectData.CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
         objectData.LastEdited = dr.LastEdited
         objectData.LastEditedBy = dr.LastEditedBy
         objectData.LastEditedBy_Name = dr.LastEditedBy_Name
-        objectData.LastEditedBy_DisplayName = Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+        objectData.LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
         objectData.ParentId = dr.ParentId
         ' ParentType arrives as a plain integer from the wrapper.
         objectData.ParentType = dr.ParentType

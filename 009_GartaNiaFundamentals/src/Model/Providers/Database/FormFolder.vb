@@ -109,11 +109,11 @@ Namespace Model.Providers.Database
             objectData.CreatedBy_Name = dr.CreatedBy_Name
             ' Display names are not read from the row. Each one costs a separate UserInformation
             ' lookup built from the user id and the stored name.
-            objectData.CreatedBy_DisplayName = Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+            objectData.CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
             objectData.LastEdited = dr.LastEdited
             objectData.LastEditedBy = dr.LastEditedBy
             objectData.LastEditedBy_Name = dr.LastEditedBy_Name
-            objectData.LastEditedBy_DisplayName = Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+            objectData.LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
             objectData.ParentId = dr.ParentId
             ' ParentType comes back as a plain integer and must match an Enums.NodeType value.
             objectData.ParentType = CType(dr.ParentType, Enums.NodeType)

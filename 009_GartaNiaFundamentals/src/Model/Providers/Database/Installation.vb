@@ -75,7 +75,7 @@ Namespace Model.Providers.Database
             ObjectData.CustomerId = dr.CustomerId
             ObjectData.Description = dr.Description
             ObjectData.APIKey = dr.APIKey
-            ObjectData.LicenseKey = LicenseManager.Installation.DecryptData(dr.LicenseKey, "<license-key-encryption-key>")
+            ObjectData.LicenseKey = GartaNia.Fundamentals.Model.LicenseManager.Installation.DecryptData(dr.LicenseKey, "<license-key-encryption-key>")
             ObjectData.CreatedBy = dr.CreatedBy
             ObjectData.Created = dr.Created
             ObjectData.DataBaseName = dr.DataBaseName
@@ -276,7 +276,7 @@ Namespace Model.Providers.Database
                 .CustomerId = dr.CustomerId
                 .Description = dr.Description
                 .APIKey = dr.APIKey
-                .LicenseKey = LicenseManager.Installation.DecryptData(dr.LicenseKey, "<license-key-encryption-key>")
+                .LicenseKey = GartaNia.Fundamentals.Model.LicenseManager.Installation.DecryptData(dr.LicenseKey, "<license-key-encryption-key>")
                 .CreatedBy = dr.CreatedBy
                 .Created = dr.Created
                 .DataBaseName = dr.DataBaseName
@@ -520,7 +520,7 @@ Namespace Model.Providers.Database
 
                     ' The value encrypted is the output of GetLicenseKeyXML, not the LicenseKey
                     ' property. Loads decrypt this value back into LicenseKey.
-                    Dim encryptedLicenseKey = LicenseManager.Installation.EncryptData(.GetLicenseKeyXML(), "<license-key-encryption-key>")
+                    Dim encryptedLicenseKey = GartaNia.Fundamentals.Model.LicenseManager.Installation.EncryptData(.GetLicenseKeyXML(), "<license-key-encryption-key>")
 
                     cm.Parameters.Add("@LicenseKey", SqlDbType.NVarChar).Value = encryptedLicenseKey
                     ' With an explicit Size of 50, SqlClient sends at most 50 characters, so
@@ -772,7 +772,7 @@ Namespace Model.Providers.Database
             ObjectData.CustomerId = dr.CustomerId
             ObjectData.Description = dr.Description
             ObjectData.APIKey = dr.APIKey
-            ObjectData.LicenseKey = LicenseManager.Installation.DecryptData(dr.LicenseKey, "<license-key-encryption-key>")
+            ObjectData.LicenseKey = GartaNia.Fundamentals.Model.LicenseManager.Installation.DecryptData(dr.LicenseKey, "<license-key-encryption-key>")
             ObjectData.CreatedBy = dr.CreatedBy
             ObjectData.Created = dr.Created
             ObjectData.DataBaseName = dr.DataBaseName

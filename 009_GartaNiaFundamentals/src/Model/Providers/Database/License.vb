@@ -51,7 +51,7 @@ Public Class License
 		conn.Close()
 
 		' The refresh takes the installation id captured before the delete.
-		If isActive Then LicenseManager.Installation.RefreshLicenseKeyParentInstallation(DatabaseProvider, currentInstallationId)
+		If isActive Then GartaNia.Fundamentals.Model.LicenseManager.Installation.RefreshLicenseKeyParentInstallation(DatabaseProvider, currentInstallationId)
 	End Sub
 
 	''' <summary>
@@ -254,7 +254,7 @@ Public Class License
 				cmd.Parameters.Add("@Note", SqlDbType.NVarChar).Value = .Note
 
 				' Dates that IsCorrectDBDate rejects are sent as NULL, not as the DateTime value.
-				If IsCorrectDBDate(.Expire) = True Then
+				If GartaNia.Fundamentals.General.IsCorrectDBDate(.Expire) = True Then
 					cmd.Parameters.Add("@Expire", SqlDbType.DateTime).Value = .Expire
 				Else
 					cmd.Parameters.Add("@Expire", SqlDbType.DateTime).Value = DBNull.Value
@@ -264,7 +264,7 @@ Public Class License
 				' sent for these fields.
 				cmd.Parameters.Add("@CreatedBy", SqlDbType.NVarChar, 50).Value = .CreatedBy
 
-				If IsCorrectDBDate(.SubscriptionEndDate) = True Then
+				If GartaNia.Fundamentals.General.IsCorrectDBDate(.SubscriptionEndDate) = True Then
 					cmd.Parameters.Add("@SubscriptionEndDate", SqlDbType.DateTime).Value = .SubscriptionEndDate
 				Else
 					cmd.Parameters.Add("@SubscriptionEndDate", SqlDbType.DateTime).Value = DBNull.Value
@@ -290,7 +290,7 @@ Public Class License
 			Dim returnId As Integer = CType(cmd.Parameters("@ReturnId").Value, Integer)
 			' This runs while this method's connection is still open; the connection is closed
 			' only in the Finally block.
-			LicenseManager.Installation.RefreshLicenseKeyParentInstallation(DatabaseProvider, license.InstallationId)
+			GartaNia.Fundamentals.Model.LicenseManager.Installation.RefreshLicenseKeyParentInstallation(DatabaseProvider, license.InstallationId)
 
 			Return returnId
 

@@ -75,10 +75,10 @@ Namespace Model.Providers.Database
             ObjectData.ModuleId = dr.ModuleId
             ' Expire and Count are normalised through the License helpers rather than copied raw,
             ' so a loaded object holds values in the form Save checks before writing.
-            ObjectData.Expire = LicenseManager.License.CorrectDateToDBDate(dr.Expire)
+            ObjectData.Expire = GartaNia.Fundamentals.Model.LicenseManager.License.CorrectDateToDBDate(dr.Expire)
             ObjectData.CreatedBy = dr.CreatedBy
             ObjectData.Created = dr.Created
-            ObjectData.Count = LicenseManager.License.CorrectInteger(dr.Count, dr.IsCountModule)
+            ObjectData.Count = GartaNia.Fundamentals.Model.LicenseManager.License.CorrectInteger(dr.Count, dr.IsCountModule)
             ObjectData.IsCountModule = dr.IsCountModule
         End Sub
         Private Function LicenseModuleLoadById_DR(ByVal licenseModuleId As Integer) As SqlClient.SqlDataReader
@@ -118,10 +118,10 @@ Namespace Model.Providers.Database
             ObjectData.LicenseModuleId = dr.ID
             ObjectData.LicenseId = dr.LicenseId
             ObjectData.ModuleId = dr.ModuleId
-            ObjectData.Expire = LicenseManager.License.CorrectDateToDBDate(dr.Expire)
+            ObjectData.Expire = GartaNia.Fundamentals.Model.LicenseManager.License.CorrectDateToDBDate(dr.Expire)
             ObjectData.CreatedBy = dr.CreatedBy
             ObjectData.Created = dr.Created
-            ObjectData.Count = LicenseManager.License.CorrectInteger(dr.Count, dr.IsCountModule)
+            ObjectData.Count = GartaNia.Fundamentals.Model.LicenseManager.License.CorrectInteger(dr.Count, dr.IsCountModule)
             ObjectData.IsCountModule = dr.IsCountModule
         End Sub
         Private Function LicenseModuleLoadByLicenseId_DR(licenseId As Integer) As SqlClient.SqlDataReader
@@ -165,8 +165,8 @@ Namespace Model.Providers.Database
                 ' are ignored. Enum.IsDefined is given an Integer here, so this relies on
                 ' LicenseType having Integer as its underlying type.
                 If [Enum].IsDefined(GetType(License.LicenseType), dr.ID) Then
-                    .Name = License.License.GetLicenseTypeName(CType(dr.ID, License.LicenseType), False)
-                    .Description = License.License.GetLicenseTypeDescription(CType(dr.ID, License.LicenseType), False)
+                    .Name = GartaNia.Fundamentals.Model.License.License.GetLicenseTypeName(CType(dr.ID, License.LicenseType), False)
+                    .Description = GartaNia.Fundamentals.Model.License.License.GetLicenseTypeDescription(CType(dr.ID, License.LicenseType), False)
                 Else
                     .Name = dr.Name
                     .Description = dr.Description
@@ -210,10 +210,10 @@ Namespace Model.Providers.Database
             ObjectData.LicenseModuleId = dr.ID
             ObjectData.LicenseId = dr.LicenseId
             ObjectData.ModuleId = dr.ModuleId
-            ObjectData.Expire = LicenseManager.License.CorrectDateToDBDate(dr.Expire)
+            ObjectData.Expire = GartaNia.Fundamentals.Model.LicenseManager.License.CorrectDateToDBDate(dr.Expire)
             ObjectData.CreatedBy = dr.CreatedBy
             ObjectData.Created = dr.Created
-            ObjectData.Count = LicenseManager.License.CorrectInteger(dr.Count, dr.IsCountModule)
+            ObjectData.Count = GartaNia.Fundamentals.Model.LicenseManager.License.CorrectInteger(dr.Count, dr.IsCountModule)
             ObjectData.IsCountModule = dr.IsCountModule
         End Sub
         Private Function LicenseModuleLoadByLicenseIdModuleId_DR(licenseId As Integer, moduleId As Integer) As SqlClient.SqlDataReader
@@ -238,7 +238,7 @@ Namespace Model.Providers.Database
                     com.Parameters.Add("@ModuleId", SqlDbType.Int).Value = .ModuleId
 
                     'Expire
-                    If LicenseManager.License.IsCorrectDBDate(.Expire, True) Then
+                    If GartaNia.Fundamentals.Model.LicenseManager.License.IsCorrectDBDate(.Expire, True) Then
                         com.Parameters.Add("@Expire", SqlDbType.DateTime).Value = .Expire
                     Else
                         com.Parameters.Add("@Expire", SqlDbType.DateTime).Value = DBNull.Value
@@ -248,7 +248,7 @@ Namespace Model.Providers.Database
                     ' is sent.
                     com.Parameters.Add("@CreatedBy", SqlDbType.NVarChar, 50).Value = .CreatedBy
                     'Count
-                    If LicenseManager.LicenseModule.IsCorrectInteger(.Count, .ModuleId) Then
+                    If GartaNia.Fundamentals.Model.LicenseManager.LicenseModule.IsCorrectInteger(.Count, .ModuleId) Then
                         com.Parameters.Add("@Count", SqlDbType.Int).Value = .Count
                     Else
                         com.Parameters.Add("@Count", SqlDbType.Int).Value = DBNull.Value

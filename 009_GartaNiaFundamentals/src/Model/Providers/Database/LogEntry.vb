@@ -91,7 +91,7 @@ Namespace Model.Providers.Database
                 command.CommandType = CommandType.StoredProcedure
                 connection.Open()
                 command.ExecuteNonQuery()
-                Convert.ToInt32(command.Parameters("@EntryDataId").Value)
+                System.Convert.ToInt32(command.Parameters("@EntryDataId").Value)
                 result = CType(command.Parameters("@ReturnId").Value, Integer)
             Finally
                 ' The connection is closed whether or not the call threw, and any exception still
@@ -250,7 +250,7 @@ Namespace Model.Providers.Database
             objectData.ActionDate = dr.ActionDate
             objectData.PerformedBy = dr.PerformedBy
             objectData.PerformedBy_Name = dr.PerformedBy_Name
-            objectData.PerformedBy_DisplayName = Users.UserInformation.LoadById(Provider, dr.PerformedBy,
+            objectData.PerformedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.PerformedBy,
                                                                                 dr.PerformedBy_Name).DisplayName
             objectData.ItemName = dr.ItemName
             ' ItemName is treated as a label key and replaced by the label text only in the
@@ -326,7 +326,7 @@ Namespace Model.Providers.Database
             objectData.ActionDate = dr.ActionDate
             objectData.PerformedBy = dr.PerformedBy
             objectData.PerformedBy_Name = dr.PerformedBy_Name
-            objectData.PerformedBy_DisplayName = Users.UserInformation.LoadById(Provider, dr.PerformedBy,
+            objectData.PerformedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.PerformedBy,
                                                                                 dr.PerformedBy_Name).DisplayName
             objectData.ItemName = dr.ItemName
             objectData.EntryData = dr.Data
@@ -483,7 +483,7 @@ Namespace Model.Providers.Database
             objectData.ActionDate = dr.ActionDate
             objectData.PerformedBy = dr.PerformedBy
             objectData.PerformedBy_Name = dr.PerformedBy_Name
-            objectData.PerformedBy_DisplayName = Users.UserInformation.LoadById(Provider, dr.PerformedBy,
+            objectData.PerformedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.PerformedBy,
                                                                                 dr.PerformedBy_Name).DisplayName
             objectData.ItemName = dr.ItemName
             objectData.ItemNumber = dr.ItemNumber
@@ -524,7 +524,7 @@ Namespace Model.Providers.Database
             objectData.ActionDate = dr.ActionDate
             objectData.PerformedBy = dr.PerformedBy
             objectData.PerformedBy_Name = dr.PerformedBy_Name
-            objectData.PerformedBy_DisplayName = Users.UserInformation.LoadById(Provider, dr.PerformedBy,
+            objectData.PerformedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.PerformedBy,
                                                                                 dr.PerformedBy_Name).DisplayName
             objectData.ItemName = dr.ItemName
             objectData.ItemNumber = dr.ItemNumber

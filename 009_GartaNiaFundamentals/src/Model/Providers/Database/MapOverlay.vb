@@ -364,7 +364,7 @@ Namespace Model.Providers.Database
                 myCommand.CommandType = CommandType.StoredProcedure
                 myConnection.Open()
                 myCommand.ExecuteNonQuery()
-                returnValue = Convert.ToInt32(myCommand.Parameters("@ReturnId").Value)
+                returnValue = System.Convert.ToInt32(myCommand.Parameters("@ReturnId").Value)
             Catch ex As Exception
                 ' The Finally block still runs, so the connection is closed on this path as well.
                 Return 0

@@ -184,14 +184,14 @@ Namespace Model.Providers.Database
                 objectData.CreatedBy_Name = .CreatedBy_Name
                 ' Display names are resolved through UserInformation for every row, once for the
                 ' creator and once for the last editor.
-                objectData.CreatedBy_DisplayName = Users.UserInformation.LoadById(Provider, .CreatedBy, .CreatedBy_Name).DisplayName
+                objectData.CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, .CreatedBy, .CreatedBy_Name).DisplayName
                 objectData.LastEdited = .LastEdited
                 objectData.LastEditedBy = .LastEditedBy
                 objectData.LastEditedBy_Name = .LastEditedBy_Name
                 ' The IsImageFolder column holds the FolderTypes value. CType does not check the
                 ' range, so an unknown number becomes an unnamed enum value.
                 objectData.FolderType = CType(.IsImageFolder, GartaNia.Fundamentals.Model.FileFolder.FolderTypes)
-                objectData.LastEditedBy_DisplayName = Users.UserInformation.LoadById(Provider, .LastEditedBy, .LastEditedBy_Name).DisplayName
+                objectData.LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, .LastEditedBy, .LastEditedBy_Name).DisplayName
                 objectData.ParentId = .RefNodeId
                 ' NodeType, Type and PermissionRootTableId are plain integer columns. Each is cast
                 ' to its enum without validation.
@@ -379,12 +379,12 @@ Namespace Model.Providers.Database
                 .Created = dr.Created
                 .CreatedBy = dr.CreatedBy
                 .CreatedBy_Name = dr.CreatedBy_Name
-                .CreatedBy_DisplayName = Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+                .CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
                 .LastEdited = dr.LastEdited
                 .LastEditedBy = dr.LastEditedBy
                 .LastEditedBy_Name = dr.LastEditedBy_Name
                 .FolderType = CType(dr.IsImageFolder, GartaNia.Fundamentals.Model.FileFolder.FolderTypes)
-                .LastEditedBy_DisplayName = Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+                .LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
                 .ParentId = dr.RefNodeId
                 .ParentType = CType(dr.NodeType, GartaNia.Fundamentals.Enums.NodeType)
 
@@ -494,12 +494,12 @@ Namespace Model.Providers.Database
                 .Created = dr.Created
                 .CreatedBy = dr.CreatedBy
                 .CreatedBy_Name = dr.CreatedBy_Name
-                .CreatedBy_DisplayName = Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+                .CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
                 .LastEdited = dr.LastEdited
                 .LastEditedBy = dr.LastEditedBy
                 .LastEditedBy_Name = dr.LastEditedBy_Name
                 .FolderType = CType(dr.IsImageFolder, GartaNia.Fundamentals.Model.FileFolder.FolderTypes)
-                .LastEditedBy_DisplayName = Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+                .LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
                 .ParentId = dr.RefNodeId
                 .ParentType = CType(dr.NodeType, GartaNia.Fundamentals.Enums.NodeType)
 
@@ -579,7 +579,7 @@ Namespace Model.Providers.Database
         ''' </summary>
         Public Overrides Sub Move(fileFolderId As Integer, moveToId As Integer, moveToNodeType As Enums.NodeType, offlineState As Enums.OfflineState, Optional logEntryData As String = "")
 
-            PathElement.GetPathString(Me.DatabaseProvider, fileFolderId, Enums.NodeType.FileFolder, False, False)
+            GartaNia.Fundamentals.Model.PathElement.GetPathString(Me.DatabaseProvider, fileFolderId, Enums.NodeType.FileFolder, False, False)
 
             ' This connection uses the provider's ConnectionStringWithDecupleTimeOut instead of
             ' the usual ConnectionString.
@@ -603,7 +603,7 @@ Namespace Model.Providers.Database
             ' log usage 
             UsageLists.MostRecentlyUsedBaseItem.LogMoveUsage(Me.DatabaseProvider, moveToNodeType, moveToId)
 
-            Dim logEntry As String = PathElement.GetPathString(Me.DatabaseProvider, fileFolderId, Enums.NodeType.FileFolder, False, False)
+            Dim logEntry As String = GartaNia.Fundamentals.Model.PathElement.GetPathString(Me.DatabaseProvider, fileFolderId, Enums.NodeType.FileFolder, False, False)
             ' The log entry is written for the moved folder, by the current user, with
             ' logEntryData as its payload.
             Log.LogEntry.Log(Me.DatabaseProvider, fileFolderId, CType(3, Enums.TableId), Me.DatabaseProvider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.Move, "", logEntryData, 0)

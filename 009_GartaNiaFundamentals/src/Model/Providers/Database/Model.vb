@@ -165,7 +165,7 @@ Namespace Model.Providers.Database
                 ConnectionSQL.Open()
                 CommandSQL.ExecuteNonQuery()
                 ' Save returns the procedure's return value, not a count of affected rows.
-                Result = Convert.ToInt32(CommandSQL.Parameters("@ReturnId").Value)
+                Result = System.Convert.ToInt32(CommandSQL.Parameters("@ReturnId").Value)
 
             Catch ex As Exception
                 ' Any exception is caught and reported as 0, so a caller cannot tell a failure

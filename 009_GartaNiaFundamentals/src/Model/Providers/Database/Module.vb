@@ -140,8 +140,8 @@ Namespace Model.Providers.Database
                 .ModuleId = dr.ID()
 
                 If [Enum].IsDefined(GetType(GartaNia.Fundamentals.Model.License.LicenseType), dr.ID()) Then
-                    .Name = License.License.GetLicenseTypeName(dr.ID(), False)
-                    .Description = License.License.GetLicenseTypeDescription(dr.ID(), False)
+                    .Name = GartaNia.Fundamentals.Model.License.License.GetLicenseTypeName(dr.ID(), False)
+                    .Description = GartaNia.Fundamentals.Model.License.License.GetLicenseTypeDescription(dr.ID(), False)
                 Else
                     .Name = dr.Name()
                     .Description = dr.Description()
@@ -201,8 +201,8 @@ Namespace Model.Providers.Database
             With ObjectData
                 .ModuleId = dr.ID()
                 If [Enum].IsDefined(GetType(GartaNia.Fundamentals.Model.License.LicenseType), dr.ID()) Then
-                    .Name = License.License.GetLicenseTypeName(dr.ID(), False)
-                    .Description = License.License.GetLicenseTypeDescription(dr.ID(), False)
+                    .Name = GartaNia.Fundamentals.Model.License.License.GetLicenseTypeName(dr.ID(), False)
+                    .Description = GartaNia.Fundamentals.Model.License.License.GetLicenseTypeDescription(dr.ID(), False)
                 Else
                     .Name = dr.Name()
                     .Description = dr.Description()
@@ -263,8 +263,8 @@ Namespace Model.Providers.Database
             With ObjectData
                 .ModuleId = dr.ID()
                 If [Enum].IsDefined(GetType(GartaNia.Fundamentals.Model.License.LicenseType), dr.ID()) Then
-                    .Name = License.License.GetLicenseTypeName(dr.ID(), False)
-                    .Description = License.License.GetLicenseTypeDescription(dr.ID(), False)
+                    .Name = GartaNia.Fundamentals.Model.License.License.GetLicenseTypeName(dr.ID(), False)
+                    .Description = GartaNia.Fundamentals.Model.License.License.GetLicenseTypeDescription(dr.ID(), False)
                 Else
                     .Name = dr.Name()
                     .Description = dr.Description()

@@ -77,7 +77,7 @@ Namespace Model.Providers.Database
             ' A zero id skips the lookup and leaves CheckedOutTo as constructed. Each nonzero row
             ' costs one extra user load while the reader is still open.
             If dr.CheckedOutToUserId <> 0 Then
-              .CheckedOutTo = Users.UserInformation.LoadById(Provider, dr.CheckedOutToUserId)
+              .CheckedOutTo = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CheckedOutToUserId)
             End If
 
             .ReadOnlyExtension = dr.ReadOnlyExtension
@@ -295,7 +295,7 @@ Namespace Model.Providers.Database
 
 
             If dr.CheckedOutToUserId <> 0 Then
-              .CheckedOutTo = Users.UserInformation.LoadById(Provider, dr.CheckedOutToUserId)
+              .CheckedOutTo = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CheckedOutToUserId)
             End If
 
             .ReadOnlyExtension = dr.ReadOnlyExtension
@@ -472,7 +472,7 @@ Namespace Model.Providers.Database
         .MinorVersion = dr.MinorVersion
 
         If dr.CheckedOutToUserId <> 0 Then
-          .CheckedOutTo = Users.UserInformation.LoadById(Provider, dr.CheckedOutToUserId)
+          .CheckedOutTo = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CheckedOutToUserId)
         End If
 
         .ReadOnlyExtension = dr.ReadOnlyExtension
@@ -610,7 +610,7 @@ Namespace Model.Providers.Database
 
 
             If dr.CheckedOutToUserId <> 0 Then
-              .CheckedOutTo = Users.UserInformation.LoadById(Provider, dr.CheckedOutToUserId)
+              .CheckedOutTo = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CheckedOutToUserId)
             End If
 
             .ReadOnlyExtension = dr.ReadOnlyExtension

@@ -324,7 +324,7 @@ Partial Public Class MostRecentlyUsed
 
 			' A CheckedOutToUserId of 0 is treated as not checked out, and CheckedOutTo is then
 			' left untouched.
-			If dr.CheckedOutToUserId <> 0 Then .CheckedOutTo = Users.UserInformation.LoadById(Provider, dr.CheckedOutToUserId)
+			If dr.CheckedOutToUserId <> 0 Then .CheckedOutTo = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CheckedOutToUserId)
 
 			.ReadOnlyExtension = dr.ReadOnlyExtension
 			.Link = dr.Link
@@ -335,21 +335,21 @@ Partial Public Class MostRecentlyUsed
 			.PathToThumbnail = dr.PathToThumbnail
 
 			' The path is resolved per row from the record id as a Template node.
-			.TemplatePath = PathElement.GetPathString(DatabaseProvider, dr.recordid, NodeType.Template, False, False)
+			.TemplatePath = GartaNia.Fundamentals.Model.PathElement.GetPathString(DatabaseProvider, dr.recordid, NodeType.Template, False, False)
 
 			.Created = dr.Created
 			.CreatedBy = dr.CreatedBy
 			' An id with no matching user gives an empty name instead of Nothing. The same applies
 			' to LastEditedBy and PublishedBy.
-			Dim userInfo As Users.UserInformation = Users.UserInformation.LoadById(Provider, dr.CreatedBy)
+			Dim userInfo As GartaNia.Fundamentals.Model.Users.UserInformation = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy)
 			.CreatedBy_Name = If(userInfo IsNot Nothing, userInfo.DisplayName, String.Empty).ToString
 			.LastEdited = dr.LastEdited
 			.LastEditedBy = dr.LastEditedBy
-			userInfo = Users.UserInformation.LoadById(Provider, dr.LastEditedBy)
+			userInfo = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy)
 			.LastEditedBy_Name = If(userInfo IsNot Nothing, userInfo.DisplayName, String.Empty).ToString
 			.Published = dr.Published
 			.PublishedBy = dr.PublishedBy
-			userInfo = Users.UserInformation.LoadById(Provider, dr.PublishedBy)
+			userInfo = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.PublishedBy)
 			.PublishedBy_Name = If(userInfo IsNot Nothing, userInfo.DisplayName, String.Empty).ToString
 
 			.DefaultNameFormat = dr.DefaultNameFormat

@@ -87,7 +87,7 @@ Namespace Model.Providers.Database
                 FileNode.ColumnView = DR.ColumnView
                 FileNode.UserColumnView = DR.UserColumnView
                 If parentType = NodeType.FileType Then
-                  FileNode.LocationPath = PathElement.GetPathString(Me.DatabaseProvider, DR.Id, NodeType.File, False, False)
+                  FileNode.LocationPath = GartaNia.Fundamentals.Model.PathElement.GetPathString(Me.DatabaseProvider, DR.Id, NodeType.File, False, False)
                   ' Under a file type parent the path drops its first segment and its last two.
                   ' For example, "Root\Unit\Sub\Case\Name" becomes "Unit\Sub". When there is no
                   ' backslash, IndexOf returns -1, so Substring(0) keeps the whole string.
@@ -136,7 +136,7 @@ Namespace Model.Providers.Database
                 FileFolderNode.ColumnView = DR.ColumnView
                 FileFolderNode.UserColumnView = DR.UserColumnView
                 If parentType = NodeType.FileType Then
-                  FileFolderNode.LocationPath = PathElement.GetPathString(Me.DatabaseProvider, DR.Id, NodeType.FileFolder, False, False)
+                  FileFolderNode.LocationPath = GartaNia.Fundamentals.Model.PathElement.GetPathString(Me.DatabaseProvider, DR.Id, NodeType.FileFolder, False, False)
                   ' Same trimming as for files: the first segment and the last two are removed.
                   ' For example, "Root\Unit\Sub\Case\Name" becomes "Unit\Sub".
                   FileFolderNode.LocationPath = FileFolderNode.LocationPath.Substring(FileFolderNode.LocationPath.IndexOf("\") + 1)
@@ -280,7 +280,7 @@ Namespace Model.Providers.Database
           UpdateColumnViewProperty(lvec, Me.DatabaseProvider)
 
           
-          Dim sortingType As SettingDropDownItemNew = DirectCast(Setting.Setting.LoadBySettingId(Me.DatabaseProvider, SettingEnum.EmailClientSortingID), DropDownValueNew)(TypeSetting.UserSetting)
+          Dim sortingType As SettingDropDownItemNew = DirectCast(GartaNia.Fundamentals.Model.Setting.Setting.LoadBySettingId(Me.DatabaseProvider, SettingEnum.EmailClientSortingID), DropDownValueNew)(TypeSetting.UserSetting)
 	        lvec.SortingType = sortingType
           ' Sorting happens after the loop, so the list comes back in SortValue order, not in the
           ' order the procedure returned the rows.

@@ -82,7 +82,7 @@ Partial Public Class NodeBase
     ''' </summary>
     ''' <param name="search">The search.</param>
     ''' <returns>GartaNiaObjectList(Of NodeBase).</returns>
-    Public Overrides Function SearchFileFolders(ByVal search As Search, ByVal recordIdString As String) As GartaNiaObjectList(Of Model.Nodes.NodeBase)
+    Public Overrides Function SearchFileFolders(ByVal search As GartaNia.Fundamentals.Model.Search, ByVal recordIdString As String) As GartaNiaObjectList(Of Model.Nodes.NodeBase)
         Dim fullNodeList As GartaNiaObjectList(Of Model.Nodes.NodeBase) = New GartaNiaObjectList(Of Model.Nodes.NodeBase)()
 
         ' A Nothing search result leads to an empty list, never to Nothing.
@@ -141,7 +141,7 @@ Partial Public Class NodeBase
     ''' Searches organisational-unit folders and returns one OU folder node per match, all under the
     ''' same fixed parent.
     ''' </summary>
-    Public Overrides Function SearchOuFolders(search As Search, recordIdString As String) As GartaNiaObjectList(Of Model.Nodes.NodeBase)
+    Public Overrides Function SearchOuFolders(search As GartaNia.Fundamentals.Model.Search, recordIdString As String) As GartaNiaObjectList(Of Model.Nodes.NodeBase)
         Dim fullNodeList As GartaNiaObjectList(Of Model.Nodes.NodeBase) = New GartaNiaObjectList(Of Model.Nodes.NodeBase)()
 
         ' recordIdString is passed as the sixth argument here, where SearchFileFolders passes it
@@ -452,7 +452,7 @@ Partial Public Class NodeBase
     Private Function GetCurrencyList() As GartaNiaObjectList(Of Model.Nodes.NodeBase)
         Dim nodeList As GartaNiaObjectList(Of Model.Nodes.NodeBase) = New GartaNiaObjectList(Of Model.Nodes.NodeBase)()
 
-        Dim list As GartaNiaObjectList(Of Currency.Currency) = Currency.Currency.LoadAll(DatabaseProvider)
+        Dim list As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Currency.Currency) = GartaNia.Fundamentals.Model.Currency.Currency.LoadAll(DatabaseProvider)
 
         For Each Item As Currency.Currency In list
             Dim T As Model.Nodes.CurrencyNode = Model.Nodes.CurrencyNode.Create(DatabaseProvider)
@@ -525,9 +525,9 @@ Partial Public Class NodeBase
                     activitiesList.Add(templateNode)
 
                 Case VirtualNodeType.NumberSeriesDocument
-                    Dim loadedNumberSeriesList As GartaNiaObjectList(Of NumberSeries) = DatabaseProvider.NumberSeries.LoadByType(NumberSeries.NumberSeriesType.Document)
+                    Dim loadedNumberSeriesList As GartaNiaObjectList(Of NumberSeries) = DatabaseProvider.NumberSeries.LoadByType(GartaNia.Fundamentals.Model.NumberSeries.NumberSeriesType.Document)
 
-                    For Each numberSerie As NumberSeries In loadedNumberSeriesList
+                    For Each numberSerie As GartaNia.Fundamentals.Model.NumberSeries In loadedNumberSeriesList
                         Dim numberSeriesNode As Model.Nodes.NumberSeriesNode = New Model.Nodes.NumberSeriesNode(DatabaseProvider)
 
                         numberSeriesNode.Id = numberSerie.NumberSeriesId
@@ -543,9 +543,9 @@ Partial Public Class NodeBase
                         activitiesList.Add(numberSeriesNode)
                     Next
                 Case VirtualNodeType.NumberSeriesFile
-                    Dim loadedNumberSeriesList As GartaNiaObjectList(Of NumberSeries) = DatabaseProvider.NumberSeries.LoadByType(NumberSeries.NumberSeriesType.File)
+                    Dim loadedNumberSeriesList As GartaNiaObjectList(Of NumberSeries) = DatabaseProvider.NumberSeries.LoadByType(GartaNia.Fundamentals.Model.NumberSeries.NumberSeriesType.File)
 
-                    For Each numberSerie As NumberSeries In loadedNumberSeriesList
+                    For Each numberSerie As GartaNia.Fundamentals.Model.NumberSeries In loadedNumberSeriesList
                         Dim numberSeriesNode As Model.Nodes.NumberSeriesNode = New Model.Nodes.NumberSeriesNode(DatabaseProvider)
                         numberSeriesNode.Id = numberSerie.NumberSeriesId
                         numberSeriesNode.Name = numberSerie.DisplayName
@@ -557,9 +557,9 @@ Partial Public Class NodeBase
                         activitiesList.Add(numberSeriesNode)
                     Next
                 Case VirtualNodeType.NumberSeriesTemplate
-                    Dim loadedNumberSeriesList As GartaNiaObjectList(Of NumberSeries) = DatabaseProvider.NumberSeries.LoadByType(NumberSeries.NumberSeriesType.Template)
+                    Dim loadedNumberSeriesList As GartaNiaObjectList(Of NumberSeries) = DatabaseProvider.NumberSeries.LoadByType(GartaNia.Fundamentals.Model.NumberSeries.NumberSeriesType.Template)
 
-                    For Each numberSerie As NumberSeries In loadedNumberSeriesList
+                    For Each numberSerie As GartaNia.Fundamentals.Model.NumberSeries In loadedNumberSeriesList
                         Dim numberSeriesNode As Model.Nodes.NumberSeriesNode = New Model.Nodes.NumberSeriesNode(DatabaseProvider)
                         numberSeriesNode.Id = numberSerie.NumberSeriesId
                         numberSeriesNode.Name = numberSerie.DisplayName

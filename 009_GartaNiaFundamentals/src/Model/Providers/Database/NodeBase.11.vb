@@ -237,7 +237,7 @@ Partial Public Class NodeBase
             End While
 
             ' Set sorting type.
-            Dim sortingTypeSetting As SettingDropDownItemNew = CType(Setting.Setting.LoadBySettingId(DatabaseProvider, SettingEnum.NodeSorting_WebEnabledCases), DropDownValueNew)(TypeSetting.UserSetting)
+            Dim sortingTypeSetting As SettingDropDownItemNew = CType(GartaNia.Fundamentals.Model.Setting.Setting.LoadBySettingId(DatabaseProvider, SettingEnum.NodeSorting_WebEnabledCases), DropDownValueNew)(TypeSetting.UserSetting)
             nodes.SortingType = sortingTypeSetting
             nodes.Sort("SortValue", Global.System.ComponentModel.ListSortDirection.Ascending)
 

@@ -236,7 +236,7 @@ Namespace Model.Providers.Database
             End If
         End Function
 
-        Private Sub FillProperties(ByRef OU As GartaNia.Fundamentals.Model.Nodes.OU, GetRootDR As NodeBase.GetRootOU)
+        Private Sub FillProperties(ByRef OU As GartaNia.Fundamentals.Model.Nodes.OU, GetRootDR As GartaNia.Fundamentals.Model.Providers.Database.NodeBase.GetRootOU)
             If Not OU Is Nothing Then
                 OU.Id = GetRootDR.Id
                 OU.Name = GetRootDR.Name

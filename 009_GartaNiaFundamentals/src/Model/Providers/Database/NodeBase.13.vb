@@ -377,7 +377,7 @@ Namespace Model.Providers.Database
                     Select Case currentNodeType
                         Case NodeType.Document
                             currentNode = New Document(DatabaseProvider)
-                            Dim doc As Document = CType(currentNode, Document)
+                            Dim doc As GartaNia.Fundamentals.Model.Document = CType(currentNode, Document)
                             doc.CheckedOutTo = dr.CheckedOutTo
                             doc.Extension = dr.Extension
                             doc.FileStatusId = dr.Status
@@ -385,11 +385,11 @@ Namespace Model.Providers.Database
                             doc.FileSize = dr.FileSize
                         Case NodeType.File
                             currentNode = New File(DatabaseProvider)
-                            Dim fileNode As File = CType(currentNode, File)
+                            Dim fileNode As GartaNia.Fundamentals.Model.File = CType(currentNode, File)
                             fileNode.Status = dr.Status
                         Case NodeType.FileFolder
                             currentNode = New FileFolder(DatabaseProvider)
-                            Dim fileFolderNode As FileFolder = CType(currentNode, FileFolder)
+                            Dim fileFolderNode As GartaNia.Fundamentals.Model.FileFolder = CType(currentNode, FileFolder)
                             fileFolderNode.FileId = dr.FileId
                             fileFolderNode.FileStatusId = dr.Status
                             fileFolderNode.ParentFileIsLocked = dr.ParentFileIsLocked

@@ -27,7 +27,7 @@ Namespace Model.Providers.Database
             Else
                 _nodeType = nodeType
             End If
-            For Each pathItem As PathElement In PathElement.GetTreePath(DatabaseProvider, id, _nodeType, TreeType.Template)
+            For Each pathItem As GartaNia.Fundamentals.Model.PathElement In PathElement.GetTreePath(DatabaseProvider, id, _nodeType, TreeType.Template)
                 Dim node As Fundamentals.Model.Nodes.NodeBase
                 Select Case pathItem.Type
                     Case NodeType.Template

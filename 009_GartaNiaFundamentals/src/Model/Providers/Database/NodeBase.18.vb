@@ -17,74 +17,7 @@ Partial Public Class NodeBase
     Partial Private Class GetLevelOU
         Inherits Provider.StoredProcedureWrapperBase
 
-        ''' <summary>
-        ''' Each field holds a column ordinal, not a column value, so all of them are Int32 whatever
-        ''' SQL type is noted beside them. Every property passes its ordinal to GartaNiaDB on each
-        ''' get, and nothing is cached between calls. These wrapper classes are compiled only when
-        ''' the APPLICATION constant is "DNWE".
-        ''' </summary>
-        Private _IsOffline As Int32
-        Private _FileId As Int32
-        Private _OUId As Int32
-        Private _Number As Int32
-        Private _TypeId As Int32
-        Private _DisplayNamePattern As Int32
-        Private _FullOffline As Int32
-        Private _Status As Int32
-        Private _Description As Int32
-        Private _FileFileId As Int32
-        Private _FileTitle As Int32
-        Private _FileNumber As Int32
-        Private _FileSize As Int32
-        Private _DocumentType As Int32
-        Private _PublishedBy As Int32
-        Private _HasDocumentsOrDocumentShortCuts As Int32
-        Private _HasChildNodes As Int32
-        Private _OutlookItemKind As Int32 'int
-        Private _ColumnView As Int32 ' int
-        Private _HasShortcut As Int32 'bit
-        Private _HasWebPage As Int32 ' bit
-        Private _TreeNodeFont As Int32 'nvarchar
-        Private _PermissionRootRecordId As Int32 ' int
-        Private _PermissionRootTableId As Int32 'smallint 
-        Private _PermissionsDisconnected As Int32 'bit 
-        Private _UserColumnView As Int32 ' int
-        Private _SynchronizeSource As Int32 'int
-        Private _ParentFileRefNodeId As Int32 ' int
-        Private _ParentFileNodeType As Int32 ' int
-        Private _Link As Int32 ' nvarchr
-        Private _LinkType As Int32  ' int
-        Private _CustomIconId As Int32 ' int
-        Private _PACReferenceId As Int32 ' int
-        Private _PublicAccess As Int32 ' int
-        Private _MajorVersion As Int32 ' int
-        Private _MinorVersion As Int32 ' int
-        Private _HasNotes As Int32  'bit 
-        Private _DocumentNumber As Int32 'nVarchar
-        Private _PublicAccessStatus As Int32 'int
-        Private _DocumentDirection As Int32 ' int
-        Private _HasAgendaFolder As Int32 'bit
-        Private _UseAsSource As Int32 'bit 
-        Private _Locked As Int32 'bt
-        Private _LastEditedBy As Int32 ' nvarchar
-        Private _LastEditedOn As Int32 ' datetime
-        Private _CreatedBy As Int32 ' nvarchar
-        Private _CreatedOn As Int32 'datetime
-        Private _DocumentTypeId As Int32 ' int
-        Private _Sorting As Int32 ' int
-        Private _AutomaticDiscardingState As Int32 ' int
-        Private _IsInProcessSigning As Int32
-        Private _EnvelopesSubStatusesBitSum As Int32 ' int
-        Private _CertifiedBySigning As Int32 ' int
-        Private _ParentFileIsLocked As Int32
-        Private _HasAttachment As Int32
 
-        Private _ExternalPublishFromYear As Int32
-        Private _ExternalPublishToYear As Int32
-        Private _EnableExternalPublishing As Int32
-        Private _EnableInternalPublishing As Int32
-        Private _EnableFirstAgendaPublishing As Int32
-        Private _HasChildFolders As Int32
 
 
         ''' <summary>

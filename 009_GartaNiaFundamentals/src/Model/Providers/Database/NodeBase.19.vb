@@ -17,32 +17,6 @@ Namespace Model.Providers.Database
         Partial Private Class OutlookSearchByContactDR
             Inherits Provider.StoredProcedureWrapperBase
 
-            ''' <summary>
-            ''' Each field holds a column ordinal, not a column value. Until GetOrdinal assigns them
-            ''' they all keep the Integer default of 0, so a getter used before that point reads
-            ''' column 0 whatever its name. For example, a result set with Id first and Name second
-            ''' gives _Id = 0 and _Name = 1.
-            ''' </summary>
-            Private _Id As Integer
-            Private _Name As Integer
-            Private _NodeType As Integer
-            Private _Parent As Integer
-            Private _ParentNodeType As Integer
-            Private _FileId As Integer
-            Private _FileStatusId As Integer
-            Private _IsImageFolder As Integer
-            Private _ToolTip As Integer
-            Private _IsRed As Integer
-            Private _NodeKind As Integer
-            Private _LastUsed As Integer
-            Private _Expanded As Integer
-            Private _DisplayNamePattern As Integer
-            Private _Number As Integer
-            Private _HasChildFilesOrFolders As Integer
-            Private _Locked As Integer
-            Private _HasWebPage As Integer
-            Private _TreeNodeFont As Integer
-            Private _ParentFileIsLocked As Integer
 
             ''' <summary>
             ''' Column positions are looked up by name, so the procedure may reorder its SELECT list

@@ -95,13 +95,13 @@ Namespace Model.Providers.Database
          Get
             ' The setting is read again on every access, and the loops below read it once per
             ' contact.
-            Dim settingDropDownValueNew As Setting.Value = Setting.Value.LoadById(DatabaseProvider, SettingEnum.AllowEditSynchronizedObjectsSynchronization)
+            Dim settingDropDownValueNew As GartaNia.Fundamentals.Model.Setting.Value = GartaNia.Fundamentals.Model.Setting.Value.LoadById(DatabaseProvider, SettingEnum.AllowEditSynchronizedObjectsSynchronization)
             Dim settingItem As SettingDropDownItemNew = SettingDropDownItemNew.NotDefined
             If settingDropDownValueNew IsNot Nothing Then
                settingItem = CType(settingDropDownValueNew, Setting.DropDownValueNew)(TypeSetting.UserSetting)
             End If
             If settingItem = SettingDropDownItemNew.NotDefined Then
-               settingItem = Setting.DropDownValueNew.GetDefaultItemForDropDownListItem(DatabaseProvider, SettingEnum.AllowEditSynchronizedObjectsSynchronization)
+               settingItem = GartaNia.Fundamentals.Model.Setting.DropDownValueNew.GetDefaultItemForDropDownListItem(DatabaseProvider, SettingEnum.AllowEditSynchronizedObjectsSynchronization)
             End If
             Return settingItem = SettingDropDownItemNew.Yes
          End Get

@@ -180,7 +180,7 @@ Namespace Model.Providers.Database
                 ' A name starting with "@" is a label key rather than display text, and it is
                 ' resolved through GetLabel for this provider.
                 If dr.Name.StartsWith("@") Then
-                    .Name = GetLabel(dr.Name, DatabaseProvider)
+                    .Name = GartaNia.Fundamentals.Label.GetLabel(dr.Name, DatabaseProvider)
                 Else
                     .Name = dr.Name
                 End If
@@ -497,7 +497,7 @@ Namespace Model.Providers.Database
                 If parentType = NodeType.FileType AndAlso parentId = 0 Then
                     Dim tmpNode = New Model.Nodes.FileTypeInnerNode(DatabaseProvider)
                     tmpNode.Id = parentId
-                    tmpNode.Name = GetLabel("@General_TemplateFoldersForFileType", DatabaseProvider, GetLabel("@General_NewFileType", DatabaseProvider))
+                    tmpNode.Name = GartaNia.Fundamentals.Label.GetLabel("@General_TemplateFoldersForFileType", DatabaseProvider, GartaNia.Fundamentals.Label.GetLabel("@General_NewFileType", DatabaseProvider))
                     tmpNode.Parent = 0
                     tmpNode.ParentNodeType = parentType
                     tmpNode.ToolTip = ""
@@ -516,7 +516,7 @@ Namespace Model.Providers.Database
                     If modelFileType Is Nothing Then Throw New NullReferenceException("ModelFileType")
 
                     tmpNode.Id = parentId
-                    tmpNode.Name = GetLabel("@General_TemplateFoldersForFileType", DatabaseProvider, modelFileType.Name)
+                    tmpNode.Name = GartaNia.Fundamentals.Label.GetLabel("@General_TemplateFoldersForFileType", DatabaseProvider, modelFileType.Name)
                     ' The inner template-folders node always gets Parent 0, and its Id carries the
                     ' file type id so its children can be loaded from it.
                     tmpNode.Parent = 0
@@ -634,7 +634,7 @@ Namespace Model.Providers.Database
                 End If
 
                 If Not typeFolder Is Nothing Then
-                    For Each TypeFolderItem As FileTypeFolder In typeFolder
+                    For Each TypeFolderItem As GartaNia.Fundamentals.Model.FileTypeFolder In typeFolder
                         Dim tmpnode = New Model.Nodes.FileFolder(DatabaseProvider)
 
                         'Property Folder Type  (Regular or Images) on FileTypeFolders are not used at the moment
@@ -689,7 +689,7 @@ Namespace Model.Providers.Database
                 End If
 
                 If Not documents Is Nothing Then
-                    For Each Document As FileTypeTemplateDocument In documents
+                    For Each Document As GartaNia.Fundamentals.Model.FileTypeTemplateDocument In documents
                         Dim tmpnode = New Model.Nodes.FileTypeTemplateDocument(DatabaseProvider)
                         tmpnode.Id = Document.FileTypeTemplateDocumentId
                         tmpnode.Name = Document.Name

@@ -276,49 +276,49 @@ Partial Public Class NodeBase
 
     'Add files
     If Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, [Function].General_MetaFormsFiles) Then
-      nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Files, Designer.FormKind.General))
+      nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Files, GartaNia.Fundamentals.Enums.Designer.FormKind.General))
     End If
 
     'Add Documents
     If Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, [Function].General_MetaFormsFiles) Then
-      nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Documents, Designer.FormKind.General))
+      nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Documents, GartaNia.Fundamentals.Enums.Designer.FormKind.General))
     End If
 
     'Add Letters
     If Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, [Function].General_MetaFormsFiles) Then
-      nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Letters, Designer.FormKind.General))
+      nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Letters, GartaNia.Fundamentals.Enums.Designer.FormKind.General))
     End If
 
     'Add Tasks 
     If Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, [Function].General_MetaFormsFiles) Then
-      nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Tasks, Designer.FormKind.General))
+      nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Tasks, GartaNia.Fundamentals.Enums.Designer.FormKind.General))
     End If
 
     'Add Organization
     If Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, [Function].General_MetaFormsFiles) Then
-      nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Organization, Designer.FormKind.General))
+      nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Organization, GartaNia.Fundamentals.Enums.Designer.FormKind.General))
     End If
 
     'Add Persons
     If Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, [Function].General_MetaFormsFiles) Then
-      nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Persons, Designer.FormKind.General))
+      nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Persons, GartaNia.Fundamentals.Enums.Designer.FormKind.General))
     End If
 
     'Add Workflow Forms
     If Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, [Function].General_MetaFormsFiles) Then
-      nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.WorkFlowForms, Designer.FormKind.General))
+      nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.WorkFlowForms, GartaNia.Fundamentals.Enums.Designer.FormKind.General))
     End If
 
     'Add Users
     If Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, [Function].General_MetaFormsFiles) Then
-      nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Users, Designer.FormKind.General))
+      nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Users, GartaNia.Fundamentals.Enums.Designer.FormKind.General))
     End If
 
     'Add Mailing list
     If Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, [Function].General_MetaFormsFiles) Then
-      nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.MailingLists, Designer.FormKind.General))
+      nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.MailingLists, GartaNia.Fundamentals.Enums.Designer.FormKind.General))
       ' The CheckInDoc group is added under the same check as the mailing list group.
-      nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.CheckInDoc, Designer.FormKind.General))
+      nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.CheckInDoc, GartaNia.Fundamentals.Enums.Designer.FormKind.General))
     End If
 
     Return nodeList
@@ -331,12 +331,12 @@ Partial Public Class NodeBase
 
     'Add files
     If Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, [Function].General_MetaFormsFiles) Then
-      nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Files, Designer.FormKind.MetaFormsMobileDesigner))
+      nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Files, GartaNia.Fundamentals.Enums.Designer.FormKind.MetaFormsMobileDesigner))
     End If
 
     'Add Documents
     If Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, [Function].General_MetaFormsFiles) Then
-      nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Documents, Designer.FormKind.MetaFormsMobileDesigner))
+      nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Documents, GartaNia.Fundamentals.Enums.Designer.FormKind.MetaFormsMobileDesigner))
     End If
 
     Return nodeList
@@ -349,12 +349,12 @@ Partial Public Class NodeBase
 
     'Add files
     If Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, [Function].General_MetaFormsFiles) Then
-      nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Files, Designer.FormKind.MetaFormsTabletDesigner))
+      nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Files, GartaNia.Fundamentals.Enums.Designer.FormKind.MetaFormsTabletDesigner))
     End If
 
     'Add Documents
     If Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, [Function].General_MetaFormsFiles) Then
-      nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Documents, Designer.FormKind.MetaFormsTabletDesigner))
+      nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Documents, GartaNia.Fundamentals.Enums.Designer.FormKind.MetaFormsTabletDesigner))
     End If
 
     Return nodeList
@@ -367,17 +367,17 @@ Partial Public Class NodeBase
 
     'Add files
     If Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, [Function].General_MetaFormsFiles) Then
-      nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Files, Designer.FormKind.MetaFormsDnweDesigner))
+      nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Files, GartaNia.Fundamentals.Enums.Designer.FormKind.MetaFormsDnweDesigner))
     End If
 
     'Add Documents
     If Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, [Function].General_MetaFormsFiles) Then
-      nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Documents, Designer.FormKind.MetaFormsDnweDesigner))
+      nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Documents, GartaNia.Fundamentals.Enums.Designer.FormKind.MetaFormsDnweDesigner))
     End If
 
     'Add Users
     If Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, [Function].General_MetaFormsFiles) Then
-      nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Users, Designer.FormKind.MetaFormsDnweDesigner))
+      nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Users, GartaNia.Fundamentals.Enums.Designer.FormKind.MetaFormsDnweDesigner))
     End If
 
     Return nodeList

@@ -401,7 +401,7 @@ Namespace Model.Providers.Database
 
             Dim parentPath As GartaNiaObjectList(Of PathElement) = PathElement.GetTreePath(Me.DatabaseProvider, id, nodeType, TreeType.Document_Structure)
 
-            For Each prt As PathElement In parentPath
+            For Each prt As GartaNia.Fundamentals.Model.PathElement In parentPath
                 Dim node As JournalItemNode
                 Select Case prt.Type
                     Case NodeType.Journal

@@ -39,7 +39,7 @@ Partial Public Class NodeBase
         ElseIf parentId = 22 OrElse parentId = 21 OrElse parentId = 24 Then
             GetVirtualNodeLevel = Profile_LoadTreeLevel(parentId, parentType)
         ElseIf parentId = 11 OrElse parentId = 81 OrElse parentId = 82 OrElse parentId = 83 Then
-            GetVirtualNodeLevel = Forms_LoadTreeLevel(parentId, parentType, Designer.FormKind.All)
+            GetVirtualNodeLevel = Forms_LoadTreeLevel(parentId, parentType, GartaNia.Fundamentals.Enums.Designer.FormKind.All)
         ElseIf parentId = 17 OrElse parentId = 15 OrElse parentId = 16 OrElse parentId = 33 OrElse parentId = 36 OrElse parentId = 18 Then
             GetVirtualNodeLevel = AddressBookAdministrationNode_LoadTreeLevel(parentId, parentType)
         ElseIf parentId = 27 OrElse parentId = 28 OrElse parentId = 29 OrElse parentId = 30 OrElse parentId = 14 OrElse parentId = 13 OrElse parentId = 12 OrElse parentId = 93 OrElse parentId = 25 OrElse parentId = 26 OrElse parentId = 19 OrElse parentId = 98 Then

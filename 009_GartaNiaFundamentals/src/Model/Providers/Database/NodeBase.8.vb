@@ -138,7 +138,7 @@ Namespace Model.Providers.Database
 							Dim hierarchyItems As GartaNiaObjectList(Of HierarchyItem) = DatabaseProvider.OrganizationHierachy.LoadByParent(parentId, nodeType, 0, fileViewId, nextNodeId,
 																											 nextNodeType, False, True, False, False,
 																											 False, 0, 0, "", "", 0, 0, "",
-																											 FileFolder.FolderTypes.Regular, EmailGroupType.Undefined, "", False, False,
+																											 GartaNia.Fundamentals.Model.FileFolder.FolderTypes.Regular, EmailGroupType.Undefined, "", False, False,
 																											 False, False,
 																											 False, "", False, False, FavouritesListFilter.All, False, 0)
 							If hierarchyItems IsNot Nothing Then
@@ -149,7 +149,7 @@ Namespace Model.Providers.Database
 									If item IsNot Nothing Then
 										' Each item's path is resolved separately, one call per
 										' item.
-										item.Path = PathElement.GetPathString(DatabaseProvider, item.Id, item.NodeType, False, False)
+										item.Path = GartaNia.Fundamentals.Model.PathElement.GetPathString(DatabaseProvider, item.Id, item.NodeType, False, False)
 										'shortcuts should not be expandable to avoid an infinite loop
 										If item.NodeType <> NodeType.GartaNiaShortCut Then
 											If item.NodeType = NodeType.FileFolder Then
@@ -200,7 +200,7 @@ Namespace Model.Providers.Database
 								result.Add(DesignerModelFormNode.LoadTreeRoot(DatabaseProvider))
 								If DesignerModelFormNode.AllowWebForms Then
 									'only add mobile and webui root if License B2 is available
-									If License.HasModule(License.LicenseType.ApplicationBuilder2) Then
+									If License.HasModule(GartaNia.Fundamentals.Model.License.LicenseType.ApplicationBuilder2) Then
 										result.Add(DesignerModelFormNode.CreateMobileTreeRoot(DatabaseProvider))
 										result.Add(DesignerModelFormNode.CreateTabletTreeRoot(DatabaseProvider))
 									End If

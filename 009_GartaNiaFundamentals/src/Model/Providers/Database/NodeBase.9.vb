@@ -175,7 +175,7 @@ Namespace Model.Providers.Database
 
 							node = New Model.Nodes.FileFolder(DatabaseProvider)
 							node.NodeType = NodeType.filefYPara
-							node.Path = PathElement.GetPathString(DatabaseProvider, MRUItem.RecordId, NodeType.filefYPara, False, False)
+							node.Path = GartaNia.Fundamentals.Model.PathElement.GetPathString(DatabaseProvider, MRUItem.RecordId, NodeType.filefYPara, False, False)
 							node.Parent = MRUItem.ParentId
 							node.ParentNodeType = MRUItem.ParentType
 							With CType(node, Model.Nodes.FileFolder)
@@ -193,7 +193,7 @@ Namespace Model.Providers.Database
 
 							node = New Model.Nodes.File(DatabaseProvider)
 							node.NodeType = NodeType.filePara
-							node.Path = PathElement.GetPathString(DatabaseProvider, MRUItem.RecordId, NodeType.filePara, False, False)
+							node.Path = GartaNia.Fundamentals.Model.PathElement.GetPathString(DatabaseProvider, MRUItem.RecordId, NodeType.filePara, False, False)
 							node.Parent = MRUItem.ParentId
 							node.ParentNodeType = MRUItem.ParentType
 							With CType(node, Model.Nodes.File)
@@ -246,7 +246,7 @@ Namespace Model.Providers.Database
 
 							node = New Model.Nodes.OU(DatabaseProvider)
 							node.NodeType = NodeType.ouPara
-							node.Path = PathElement.GetPathString(DatabaseProvider, MRUItem.RecordId, NodeType.ouPara, False, False)
+							node.Path = GartaNia.Fundamentals.Model.PathElement.GetPathString(DatabaseProvider, MRUItem.RecordId, NodeType.ouPara, False, False)
 							With CType(node, Model.Nodes.OU)
 								.PermissionRootRecordId = MRUItem.PermissionRootRecordId
 								.PermissionRootTableId = MRUItem.PermissionRootTableId
@@ -255,7 +255,7 @@ Namespace Model.Providers.Database
 						Case TableId.OuF
 							node = New Model.Nodes.OUFolder(DatabaseProvider)
 							node.NodeType = NodeType.oufYPara
-							node.Path = PathElement.GetPathString(DatabaseProvider, MRUItem.RecordId, NodeType.oufYPara, False, False)
+							node.Path = GartaNia.Fundamentals.Model.PathElement.GetPathString(DatabaseProvider, MRUItem.RecordId, NodeType.oufYPara, False, False)
 							With CType(node, Model.Nodes.OUFolder)
 								.OUID = MRUItem.OUId
 								.PermissionRootRecordId = MRUItem.PermissionRootRecordId
@@ -372,7 +372,7 @@ Namespace Model.Providers.Database
 						node.Parent = NodeType.fileMRUPara
 						node.NodeType = NodeType.filePara
 						node.Name = .DisplayName
-						node.Path = PathElement.GetPathString(DatabaseProvider, MRUFile.RecordId, NodeType.filePara, False, False)
+						node.Path = GartaNia.Fundamentals.Model.PathElement.GetPathString(DatabaseProvider, MRUFile.RecordId, NodeType.filePara, False, False)
 						node.IsOffline = MRUFile.IsOffline
 						node.OfflineState = MRUFile.OfflineState
 

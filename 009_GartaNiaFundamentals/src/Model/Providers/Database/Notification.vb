@@ -486,7 +486,7 @@ Namespace Model.Providers.Database
           .Add("@LastEditedBy", SqlDbType.Int).Value = Me.DatabaseProvider.UserId
           ' @LastEdited is sent only for an existing notification, and only if IsCorrectDBDate
           ' accepts the value; otherwise the parameter is left out.
-          If Notification.NotificationId > 0 AndAlso IsCorrectDBDate(Notification.LastEdited) Then
+          If Notification.NotificationId > 0 AndAlso GartaNia.Fundamentals.General.IsCorrectDBDate(Notification.LastEdited) Then
             .Add("@LastEdited", SqlDbType.DateTime).Value = Notification.LastEdited
           End If
           .Add("@taskListId", SqlDbType.Int).Value = Notification.TaskListId
@@ -515,13 +515,13 @@ Namespace Model.Providers.Database
 
         ' @EntryDataId must come back non-null, because Convert.ToInt32 throws
         ' InvalidCastException on DBNull.
-        Dim entryDataId As Integer = Convert.ToInt32(command.Parameters("@EntryDataId").Value)
+        Dim entryDataId As Integer = System.Convert.ToInt32(command.Parameters("@EntryDataId").Value)
 
         Dim logEntryId As Integer
         ' A null @LogEntryId leaves logEntryId at 0, and that 0 is passed on to the conversation
         ' save.
         If command.Parameters("@LogEntryId").Value IsNot DBNull.Value Then
-          logEntryId = Convert.ToInt32(command.Parameters("@LogEntryId").Value)
+          logEntryId = System.Convert.ToInt32(command.Parameters("@LogEntryId").Value)
         End If
 
         ' Parts are saved only once a positive id exists, and they are tied to the entry data row

@@ -76,14 +76,14 @@ Namespace Model.Providers.Database
             objectData.CreatedBy = dr.CreatedBy
             objectData.CreatedBy_Name = dr.CreatedBy_Name
             ' Display names are resolved per user id, with the stored name passed alongside.
-            objectData.CreatedBy_DisplayName = Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+            objectData.CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
 
             objectData.Guid = dr.GUID
             objectData.OUFolderId = dr.FolderID
             objectData.LastEdited = dr.LastEdited
             objectData.LastEditedBy = dr.LastEditedBy
             objectData.LastEditedBy_Name = dr.LastEditedBy_Name
-            objectData.LastEditedBy_DisplayName = Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+            objectData.LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
 
             objectData.Name = dr.Name
             objectData.Description = dr.Description
@@ -271,13 +271,13 @@ Namespace Model.Providers.Database
             objectData.Created = dr.Created
             objectData.CreatedBy = dr.CreatedBy
             objectData.CreatedBy_Name = dr.CreatedBy_Name
-            objectData.CreatedBy_DisplayName = Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+            objectData.CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
             objectData.Guid = dr.GUID
             objectData.OUFolderId = dr.FolderID
             objectData.LastEdited = dr.LastEdited
             objectData.LastEditedBy = dr.LastEditedBy
             objectData.LastEditedBy_Name = dr.LastEditedBy_Name
-            objectData.LastEditedBy_DisplayName = Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+            objectData.LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
             objectData.Name = dr.Name
             objectData.Description = dr.Description
             objectData.OUId = dr.OUId

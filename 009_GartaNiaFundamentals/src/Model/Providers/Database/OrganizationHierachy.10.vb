@@ -185,7 +185,7 @@ Namespace Model.Providers.Database
         ''' stored field matches; there is no fallback for them. Every other type gets a field
         ''' object created from fieldName and type alone.
         ''' </summary>
-        Public Shared Function GetCustomField(provider As Model.Provider, type As Enums.Designer.BaseFieldType, fieldName As String) As MetaForms.Field
+        Public Shared Function GetCustomField(provider As Model.Provider, type As Enums.Designer.BaseFieldType, fieldName As String) As GartaNia.Fundamentals.Model.MetaForms.Field
             Select Case type
                 Case Enums.Designer.BaseFieldType.Category, Enums.Designer.BaseFieldType.Meta, Enums.Designer.BaseFieldType.ExternalMeta
                     Return LoadCustomField(provider, fieldName)
@@ -203,12 +203,12 @@ Namespace Model.Providers.Database
         ''' Only successful lookups are cached, so an unknown name queries the provider again on
         ''' every call. When several fields share a name, the first one returned is used and kept.
         ''' </summary>
-        Private Shared Function LoadCustomField(provider As Model.Provider, fieldName As String) As MetaForms.Field
-            Dim cusomField As MetaForms.Field
+        Private Shared Function LoadCustomField(provider As Model.Provider, fieldName As String) As GartaNia.Fundamentals.Model.MetaForms.Field
+            Dim cusomField As GartaNia.Fundamentals.Model.MetaForms.Field
             If FieldsCashe.ContainsKey(fieldName) Then
                 cusomField = FieldsCashe(fieldName)
             Else
-                Dim matchingNames As GartaNiaObjectList(Of MetaForms.Field) = provider.MetaForms_Field.LoadByNameList(fieldName)
+                Dim matchingNames As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field) = provider.MetaForms_Field.LoadByNameList(fieldName)
                 If matchingNames IsNot Nothing AndAlso matchingNames.Count > 0 Then
                     cusomField = matchingNames(0)
                     FieldsCashe.Add(fieldName, cusomField)
@@ -310,7 +310,7 @@ Namespace Model.Providers.Database
         ''' straight from the customData XML. All other types go through FieldExtractor, which for
         ''' picker fields also receives the parts of the document or file.
         ''' </summary>
-        Private Shared Function GetCustomFieldValue(customData As String, document As Model.Document, [file] As Model.File, field As MetaForms.Field, localOffsetHoursSummer As Integer, localOffsetHoursWinter As Integer, convertOADateToDate As Boolean,
+        Private Shared Function GetCustomFieldValue(customData As String, document As Model.Document, [file] As Model.File, field As GartaNia.Fundamentals.Model.MetaForms.Field, localOffsetHoursSummer As Integer, localOffsetHoursWinter As Integer, convertOADateToDate As Boolean,
                                                     dateFormat As String, timeFormat As String, databaseProvider As Provider, Optional showDisplayValue As Boolean = True, Optional pattern As String = "") As String
             If field Is Nothing Then
                 Return String.Empty
@@ -415,7 +415,7 @@ Namespace Model.Providers.Database
         ''' This overload always drops the time part and adds no local offset. It formats with the
         ''' current culture, where the other overloads use the invariant culture.
         ''' </summary>
-        Public Shared Function GetDateFieldValue(customData As String, field As MetaForms.Field, localOffsetHours As Integer, convertOADateToDate As Boolean, dateFormat As String, Optional showDisplayValue As Boolean = True, Optional pattern As String = "") As String
+        Public Shared Function GetDateFieldValue(customData As String, field As GartaNia.Fundamentals.Model.MetaForms.Field, localOffsetHours As Integer, convertOADateToDate As Boolean, dateFormat As String, Optional showDisplayValue As Boolean = True, Optional pattern As String = "") As String
             If field Is Nothing Then
                 Return String.Empty
             End If
@@ -484,8 +484,8 @@ Namespace Model.Providers.Database
             MetaForms.Field.StartUsingCache()
             Dim multipleCustomFieldsAllowed As Boolean = False
             Dim dictOfCustomFieldsAndTheirTypes As New Dictionary(Of String, Enums.Designer.BaseFieldType)
-            Dim visibleColumns As New GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor)
-            Dim sortCriteria As New GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor)
+            Dim visibleColumns As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
+            Dim sortCriteria As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
             Dim arbitraryHierarchyOperators As Integer = 0
             Dim systemFields As GartaNiaObjectList(Of Enums.Designer.BuiltInField) = Nothing
             Dim customFields As New GartaNiaObjectList(Of Model.MetaForms.Field)

@@ -20,7 +20,7 @@ Namespace Model.Providers.Database
 
 #Region " Search "
 
-        Public Overloads Function DoSearch(search As Search, documentIdString As String, fileIdString As String, fileFolderIdString As String, ouFolderIDString As String, onlyBuiltInFieldsPresent As Boolean, fieldNameTypeDictionary As Dictionary(Of String, BaseFieldType), explorerColumns As GartaNiaObjectList(Of ExplorerColumnDescriptor), sortingColumns As GartaNiaObjectList(Of ExplorerColumnDescriptor), explorerViewRowCount As Integer, metaFieldList As GartaNiaObjectList(Of Field), builtInFieldList As GartaNiaObjectList(Of BuiltInField)) As GartaNiaObjectList(Of HierarchyItem)
+        Public Overloads Function DoSearch(search As GartaNia.Fundamentals.Model.Search, documentIdString As String, fileIdString As String, fileFolderIdString As String, ouFolderIDString As String, onlyBuiltInFieldsPresent As Boolean, fieldNameTypeDictionary As Dictionary(Of String, BaseFieldType), explorerColumns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor), sortingColumns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor), explorerViewRowCount As Integer, metaFieldList As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field), builtInFieldList As GartaNiaObjectList(Of BuiltInField)) As GartaNiaObjectList(Of HierarchyItem)
 
             Dim reWriteQuery As String = String.Empty
 
@@ -151,7 +151,7 @@ Namespace Model.Providers.Database
 
                 Dim elapsedTime As TimeSpan = DateTime.Now - sortingDateTime
 
-                sortingKeySetting = CType(Setting.Setting.LoadBySettingId(DatabaseProvider, SettingEnum.OrganizationSortingLogicType), DropDownValueNew)(TypeSetting.UserSetting)
+                sortingKeySetting = CType(GartaNia.Fundamentals.Model.Setting.Setting.LoadBySettingId(DatabaseProvider, SettingEnum.OrganizationSortingLogicType), DropDownValueNew)(TypeSetting.UserSetting)
 
                 ' The list is re-sorted here only when the alphanumeric setting is combined with a
                 ' title sort. In every other case the order returned by the procedure is kept.
@@ -231,10 +231,10 @@ Namespace Model.Providers.Database
                 .CheckedOutToId = dr.CheckOutTo
                 .CheckedOutTo = UserInformation.LoadById(Provider, dr.CheckOutTo)
                 .Created = dr.Created
-                .CreatedBy_Name = UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+                .CreatedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
                 .CreatedBy_Id = dr.CreatedBy
                 .LastEdited = dr.LastEdited
-                .LastEditedBy_Name = UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+                .LastEditedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
                 .LastEditedBy_Id = dr.LastEditedBy
                 .Type = NodeType.Document
                 .MajorVersion = dr.MajorVersion
@@ -276,7 +276,7 @@ Namespace Model.Providers.Database
                 ' The publisher name is looked up only for a positive id. Otherwise
                 ' PublishedBy_Name is left as it was.
                 If dr.publishedBy > 0 Then
-                    .PublishedBy_Name = UserInformation.LoadById(Provider, dr.publishedBy, dr.publishedBy_Name).DisplayName
+                    .PublishedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.publishedBy, dr.publishedBy_Name).DisplayName
                 End If
                 .CheckOutDate = dr.CheckOutDate
 
@@ -348,8 +348,8 @@ Namespace Model.Providers.Database
                 .UseAsSource = dr.UseAsSource
 
                 .DeletedDate = dr.DeletedDate
-                .DeletedBy = UserInformation.LoadById(Provider, dr.DeletedBy, "")
-                .DeletedBy_Name = UserInformation.LoadById(Provider, dr.DeletedBy, dr.DeletedBy_Name).DisplayName
+                .DeletedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.DeletedBy, "")
+                .DeletedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.DeletedBy, dr.DeletedBy_Name).DisplayName
             End With
         End Sub
         ''' <summary>
@@ -368,10 +368,10 @@ Namespace Model.Providers.Database
                 ' from the raw title and the number using the row's pattern.
                 .DisplayName = OUItemNameFormatter.GetFileName(.DisplayName, .Number, dr.DisplayNamePattern)
                 .Created = dr.Created
-                .CreatedBy_Name = UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+                .CreatedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
                 .CreatedBy_Id = dr.CreatedBy
                 .LastEdited = dr.LastEdited
-                .LastEditedBy_Name = UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+                .LastEditedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
                 .LastEditedBy_Id = dr.LastEditedBy
                 .IsOffline = dr.IsOffline
                 If .IsOffline Then
@@ -432,10 +432,10 @@ Namespace Model.Providers.Database
                 .ParentId = dr.RefNodeId
                 .ParentType = CType(dr.NodeType, NodeType)
                 .Created = dr.Created
-                .CreatedBy_Name = UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+                .CreatedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
                 .CreatedBy_Id = dr.CreatedBy
                 .LastEdited = dr.LastEdited
-                .LastEditedBy_Name = UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+                .LastEditedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
                 .LastEditedBy_Id = dr.LastEditedBy
                 .Type = NodeType.FileShortcut
                 .Summary = dr.Summary
@@ -510,16 +510,16 @@ Namespace Model.Providers.Database
                 .ParentId = dr.RefNodeId
                 .ParentType = CType(dr.NodeType, NodeType)
                 .Created = dr.Created
-                .CreatedBy_Name = UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+                .CreatedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
                 .CreatedBy_Id = dr.CreatedBy
                 .LastEdited = dr.LastEdited
-                .LastEditedBy_Name = UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+                .LastEditedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
                 .LastEditedBy_Id = dr.LastEditedBy
                 .Type = NodeType.File
                 ' In the in/out view the summary becomes the item's path instead of the stored
                 ' summary. Id and Type are assigned above because the path lookup uses them.
                 If parentType = NodeType.InOutView Then
-                    .Summary = PathElement.GetPathString(Provider, .Id, .Type, True, True)
+                    .Summary = GartaNia.Fundamentals.Model.PathElement.GetPathString(Provider, .Id, .Type, True, True)
                 Else
                     .Summary = dr.Summary
                 End If
@@ -586,7 +586,7 @@ Namespace Model.Providers.Database
         ''' <summary>
         ''' Fills a file for the automatic discarding view.
         ''' </summary>
-        Private Overloads Sub FillProperties(ObjectData As File, dr As OrganizationHierachy_LoadAutomaticDiscardingArchieveFilesByParent)
+        Private Overloads Sub FillProperties(ObjectData As HierachyItems.Organization.File, dr As OrganizationHierachy_LoadAutomaticDiscardingArchieveFilesByParent)
             With ObjectData
                 .Id = dr.FileID
                 .FileId = dr.FileFileID
@@ -597,10 +597,10 @@ Namespace Model.Providers.Database
                 .Number = dr.Number
                 .DisplayName = OUItemNameFormatter.GetFileName(.Title, .Number, .DisplayNamePattern)
                 .Created = dr.Created
-                .CreatedBy_Name = UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+                .CreatedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
                 .CreatedBy_Id = dr.CreatedBy
                 .LastEdited = dr.LastEdited
-                .LastEditedBy_Name = UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+                .LastEditedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
                 .LastEditedBy_Id = dr.LastEditedBy
                 .Type = NodeType.File
                 .AutomaticDiscardingState = dr.AutomaticDiscardingState
@@ -609,7 +609,7 @@ Namespace Model.Providers.Database
                 ' This method never sets Discarded. Its value on the object as passed in decides,
                 ' together with the conflict flag, whether the path replaces the summary.
                 If .Discarded OrElse .AutomaticDiscardingConflict Then
-                    .Summary = PathElement.GetPathString(DatabaseProvider, .Id, NodeType.File, False, False)
+                    .Summary = GartaNia.Fundamentals.Model.PathElement.GetPathString(DatabaseProvider, .Id, NodeType.File, False, False)
                     ' Everything up to and including the first backslash is removed. With no
                     ' backslash, IndexOf returns -1 and the whole string is kept.
                     .Summary = .Summary.Substring(.Summary.IndexOf("\") + 1)

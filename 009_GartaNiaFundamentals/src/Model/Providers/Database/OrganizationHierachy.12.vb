@@ -31,10 +31,10 @@ Namespace Model.Providers.Database
                 .DisplayName = HierachyItems.Organization.OUItemNameFormatter.GetFileName(.Title, dr.Number, .DisplayNamePattern)
                 .Number = dr.Number
                 .Created = dr.Created
-                .CreatedBy_Name = Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+                .CreatedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
                 .CreatedBy_Id = dr.CreatedBy
                 .LastEdited = dr.LastEdited
-                .LastEditedBy_Name = Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+                .LastEditedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
                 .LastEditedBy_Id = dr.LastEditedBy
                 .Type = Enums.NodeType.File
                 .Summary = dr.Summary
@@ -76,10 +76,10 @@ Namespace Model.Providers.Database
                 .DisplayName = HierachyItems.Organization.OUItemNameFormatter.GetFileName(.Title, dr.Number, .DisplayNamePattern)
                 .Number = dr.Number
                 .Created = dr.Created
-                .CreatedBy_Name = Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+                .CreatedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
                 .CreatedBy_Id = dr.CreatedBy
                 .LastEdited = dr.LastEdited
-                .LastEditedBy_Name = Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+                .LastEditedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
                 .LastEditedBy_Id = dr.LastEditedBy
                 .Type = Enums.NodeType.File
                 .Summary = dr.Summary
@@ -113,10 +113,10 @@ Namespace Model.Providers.Database
                 .ParentId = dr.RefNodeId
                 .ParentType = CType(dr.NodeType, Enums.NodeType)
                 .Created = dr.Created
-                .CreatedBy_Name = Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+                .CreatedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
                 .CreatedBy_Id = dr.CreatedBy
                 .LastEdited = dr.LastEdited
-                .LastEditedBy_Name = Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+                .LastEditedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
                 .LastEditedBy_Id = dr.LastEditedBy
                 .Type = Enums.NodeType.File
                 .Summary = dr.Summary
@@ -143,10 +143,10 @@ Namespace Model.Providers.Database
                 ' Without this line the item would show the unformatted name.
                 .DisplayName = HierachyItems.Organization.OUItemNameFormatter.GetFileName(.DisplayName, dr.Number, dr.DisplayNamePattern)
                 .Created = dr.Created
-                .CreatedBy_Name = Users.UserInformation.LoadById(Provider, dr.CreatedBy_Id, dr.CreatedBy_Name).DisplayName
+                .CreatedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy_Id, dr.CreatedBy_Name).DisplayName
                 .CreatedBy_Id = dr.CreatedBy_Id
                 .LastEdited = dr.LastEdited
-                .LastEditedBy_Name = Users.UserInformation.LoadById(Provider, dr.LastEditedBy_Id, dr.LastEditedBy_Name).DisplayName
+                .LastEditedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy_Id, dr.LastEditedBy_Name).DisplayName
                 .LastEditedBy_Id = dr.LastEditedBy_Id
                 .Type = Enums.NodeType.File
                 .Summary = dr.Summary
@@ -201,10 +201,10 @@ Namespace Model.Providers.Database
                 .ParentId = dr.ParentId
                 .ParentType = CType(dr.ParentType, Enums.NodeType)
                 .Created = dr.Created
-                .CreatedBy_Name = Users.UserInformation.LoadById(Provider, dr.CreatedBy_Id, dr.CreatedBy_Name).DisplayName
+                .CreatedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy_Id, dr.CreatedBy_Name).DisplayName
                 .CreatedBy_Id = dr.CreatedBy_Id
                 .LastEdited = dr.LastEdited
-                .LastEditedBy_Name = Users.UserInformation.LoadById(Provider, dr.LastEditedBy_Id, dr.LastEditedBy_Name).DisplayName
+                .LastEditedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy_Id, dr.LastEditedBy_Name).DisplayName
                 .LastEditedBy_Id = dr.LastEditedBy_Id
                 .Type = Enums.NodeType.Document
                 .Summary = dr.Summary
@@ -234,7 +234,7 @@ Namespace Model.Providers.Database
                 .PublishedBy = dr.PublishedBy
                 ' This lookup passes no fallback name. When it returns Nothing, PublishedBy_Name
                 ' is left as it was.
-                Dim publishedBy As Users.UserInformation = Users.UserInformation.LoadById(Provider, dr.PublishedBy)
+                Dim publishedBy As GartaNia.Fundamentals.Model.Users.UserInformation = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.PublishedBy)
                 If publishedBy IsNot Nothing Then
                     .PublishedBy_Name = publishedBy.DisplayName
                 End If
@@ -281,10 +281,10 @@ Namespace Model.Providers.Database
                 .DisplayName = dr.Title
                 .Extension = dr.Extension
                 .Created = dr.Created
-                .CreatedBy_Name = Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+                .CreatedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
                 .CreatedBy_Id = dr.CreatedBy
                 .LastEdited = dr.LastEdited
-                .LastEditedBy_Name = Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+                .LastEditedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
                 .LastEditedBy_Id = dr.LastEditedBy
                 .Type = Enums.NodeType.Shortcut
                 ' A non-empty Description takes the place of Summary. Nothing or "" falls back to
@@ -304,7 +304,7 @@ Namespace Model.Providers.Database
                 .LinkType = CType(dr.LinkType, Enums.LinkType)
                 .Published = dr.Published
                 .PublishedBy = dr.PublishedBy
-                .PublishedBy_Name = Users.UserInformation.LoadById(Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
+                .PublishedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
                 .DocumentTypeId = dr.DocumentTypeId
                 .FileStatusId = dr.FileStatus
                 ' The count adds the document's own attachments, shortcut attachments and
@@ -318,7 +318,7 @@ Namespace Model.Providers.Database
                 .MailListId = dr.MailListId
                 .CheckOutDate = dr.CheckOutDate
                 .CheckedOutToId = dr.CheckOutTo
-                .CheckedOutTo = Users.UserInformation.LoadById(DatabaseProvider, dr.CheckOutTo, "")
+                .CheckedOutTo = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(DatabaseProvider, dr.CheckOutTo, "")
 
                 .TasksCount = 0
                 .HasNotes = dr.HasNotes
@@ -441,13 +441,13 @@ Namespace Model.Providers.Database
                 .ParentType = CType(dr.NodeType, Enums.NodeType)
                 .DisplayName = dr.Title
                 .CheckedOutToId = dr.CheckOutTo
-                .CheckedOutTo = Users.UserInformation.LoadById(Provider, dr.CheckOutTo)
+                .CheckedOutTo = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CheckOutTo)
                 .Extension = dr.Extension
                 .Created = dr.Created
-                .CreatedBy_Name = Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+                .CreatedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
                 .CreatedBy_Id = dr.CreatedBy
                 .LastEdited = dr.LastEdited
-                .LastEditedBy_Name = Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+                .LastEditedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
                 .LastEditedBy_Id = dr.LastEditedBy
                 .Type = Enums.NodeType.Document
                 If String.IsNullOrEmpty(dr.Description) Then
@@ -466,7 +466,7 @@ Namespace Model.Providers.Database
                 .Number = dr.Number
                 .Published = dr.Published
                 .PublishedBy = dr.PublishedBy
-                .PublishedBy_Name = Users.UserInformation.LoadById(Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
+                .PublishedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
                 .IsOffline = dr.IsOffline
                 .PathToPreview = dr.PathToPreview
                 .PathToThumbnail = dr.PathToThumbnail
@@ -477,7 +477,7 @@ Namespace Model.Providers.Database
                 .DeletedById = dr.DeletedBy
                 .DeletedRefNodeId = dr.DeletedRefNodeId
                 .DeletedRefNodeType = CType(dr.DeletedNodeType, Enums.NodeType)
-                .DeletedBy = Users.UserInformation.LoadById(Provider, dr.DeletedBy, "")
+                .DeletedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.DeletedBy, "")
                 .ReadOnlyExtension = dr.ReadOnlyExtension
                 .TypeName = dr.TypeName
                 .HasNotes = dr.HasNotes
@@ -497,8 +497,8 @@ Namespace Model.Providers.Database
                     ' A deleted document's Summary becomes its former location, replacing the
                     ' Description/Summary set above. This block must come after DeletedRefNodeType
                     ' and DeletedRefNodeId are filled, because it reads both.
-                    .Summary = PathElement.GetPathString(DatabaseProvider, .Id, Enums.NodeType.Document, False, False)
-                    If Nodes.TemplateBase.IsTempleteFolderType(.DeletedRefNodeType) Then
+                    .Summary = GartaNia.Fundamentals.Model.PathElement.GetPathString(DatabaseProvider, .Id, Enums.NodeType.Document, False, False)
+                    If GartaNia.Fundamentals.Model.Nodes.TemplateBase.IsTempleteFolderType(.DeletedRefNodeType) Then
                         ' Template folder types use fixed labels: RefNodeId 0 shows the global
                         ' label and -1 shows the mail templates label. Any other id falls through
                         ' to path trimming.

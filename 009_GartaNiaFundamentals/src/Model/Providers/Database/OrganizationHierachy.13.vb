@@ -18,13 +18,13 @@ Namespace Model.Providers.Database
         .ParentType = CType(dr.NodeType, Enums.NodeType)
         .DisplayName = dr.Title
         .CheckedOutToId = dr.CheckOutTo
-        .CheckedOutTo = Users.UserInformation.LoadById(Me.Provider, dr.CheckOutTo)
+        .CheckedOutTo = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.CheckOutTo)
         .Extension = dr.Extension
         .Created = dr.Created
-        .CreatedBy_Name = Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+        .CreatedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
         .CreatedBy_Id = dr.CreatedBy
         .LastEdited = dr.LastEdited
-        .LastEditedBy_Name = Users.UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+        .LastEditedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
         .LastEditedBy_Id = dr.LastEditedBy
         .Type = Enums.NodeType.SingleDocument
         ' The description takes precedence; the summary column is only used when the description
@@ -40,7 +40,7 @@ Namespace Model.Providers.Database
         .Number = dr.Number
         .Published = dr.Published
         .PublishedBy = dr.PublishedBy
-        .PublishedBy_Name = Users.UserInformation.LoadById(Me.Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
+        .PublishedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
         .PathToPreview = dr.PathToPreview
         .PathToThumbnail = dr.PathToThumbnail
         .ImageSize = dr.ImageSize
@@ -117,13 +117,13 @@ Namespace Model.Providers.Database
         .ParentType = CType(dr.NodeType, Enums.NodeType)
         .DisplayName = dr.Title
         .CheckedOutToId = dr.CheckOutTo
-        .CheckedOutTo = Users.UserInformation.LoadById(Me.Provider, dr.CheckOutTo)
+        .CheckedOutTo = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.CheckOutTo)
         .Extension = dr.Extension
         .Created = dr.Created
-        .CreatedBy_Name = Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+        .CreatedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
         .CreatedBy_Id = dr.CreatedBy
         .LastEdited = dr.LastEdited
-        .LastEditedBy_Name = Users.UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+        .LastEditedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
         .LastEditedBy_Id = dr.LastEditedBy
         .Type = Enums.NodeType.SingleDocument
         If String.IsNullOrEmpty(dr.Description) Then
@@ -137,7 +137,7 @@ Namespace Model.Providers.Database
         .Number = dr.Number
         .Published = dr.Published
         .PublishedBy = dr.PublishedBy
-        .PublishedBy_Name = Users.UserInformation.LoadById(Me.Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
+        .PublishedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
         .PathToPreview = dr.PathToPreview
         .PathToThumbnail = dr.PathToThumbnail
         .ImageSize = dr.ImageSize
@@ -275,13 +275,13 @@ Namespace Model.Providers.Database
         .ParentType = CType(dr.NodeType, Enums.NodeType)
         .DisplayName = dr.Title
         .CheckedOutToId = dr.CheckOutTo
-        .CheckedOutTo = Users.UserInformation.LoadById(Me.Provider, dr.CheckOutTo)
+        .CheckedOutTo = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.CheckOutTo)
         .Extension = dr.Extension
         .Created = dr.Created
-        .CreatedBy_Name = Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+        .CreatedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
         .CreatedBy_Id = dr.CreatedBy
         .LastEdited = dr.LastEdited
-        .LastEditedBy_Name = Users.UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+        .LastEditedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
         .LastEditedBy_Id = dr.LastEditedBy
         ' Shortcut rows get the Shortcut node type so they are told apart from the document they
         ' point to.
@@ -299,7 +299,7 @@ Namespace Model.Providers.Database
         .Number = dr.Number
         .Published = dr.Published
         .PublishedBy = dr.PublishedBy
-        .PublishedBy_Name = Users.UserInformation.LoadById(Me.Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
+        .PublishedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
         .IsOffline = dr.IsOffline
         .PathToPreview = dr.PathToPreview
         .PathToThumbnail = dr.PathToThumbnail
@@ -310,7 +310,7 @@ Namespace Model.Providers.Database
         .DeletedRefNodeId = dr.DeletedRefNodeId
         .DeletedRefNodeType = CType(dr.DeletedNodeType, Enums.NodeType)
         ' An empty fallback name is passed, so an unknown deleting user yields no name.
-        .DeletedBy = Users.UserInformation.LoadById(Me.Provider, dr.DeletedBy, "")
+        .DeletedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.DeletedBy, "")
         .ReadOnlyExtension = dr.ReadOnlyExtension
         .TypeName = dr.TypeName
         .HasNotes = dr.HasNotes
@@ -331,7 +331,7 @@ Namespace Model.Providers.Database
           ' For deleted items the summary is replaced by the item's stored location path,
           ' overwriting the description or summary set above, and is then cut down to a short
           ' location.
-          .Summary = PathElement.GetPathString(DatabaseProvider, .Id, Enums.NodeType.SingleDocument, False, False)
+          .Summary = GartaNia.Fundamentals.Model.PathElement.GetPathString(DatabaseProvider, .Id, Enums.NodeType.SingleDocument, False, False)
 
           ' remove root folder and all subfolders from link (Document type) / template type (Docutype)
           If Model.Nodes.TemplateBase.IsTempleteFolderType(.DeletedRefNodeType) Then
@@ -444,13 +444,13 @@ Namespace Model.Providers.Database
         .ParentType = CType(dr.NodeType, Enums.NodeType)
         .DisplayName = dr.Title
         .CheckedOutToId = dr.CheckOutTo
-        .CheckedOutTo = Users.UserInformation.LoadById(Me.Provider, dr.CheckOutTo)
+        .CheckedOutTo = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.CheckOutTo)
         .Extension = dr.Extension
         .Created = dr.Created
-        .CreatedBy_Name = Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+        .CreatedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
         .CreatedBy_Id = dr.CreatedBy
         .LastEdited = dr.LastEdited
-        .LastEditedBy_Name = Users.UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+        .LastEditedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
         .LastEditedBy_Id = dr.LastEditedBy
         .Type = Enums.NodeType.SingleDocument
         If String.IsNullOrEmpty(dr.Description) Then
@@ -464,14 +464,14 @@ Namespace Model.Providers.Database
         .Number = dr.Number
         .Published = dr.Published
         .PublishedBy = dr.PublishedBy
-        .PublishedBy_Name = Users.UserInformation.LoadById(Me.Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
+        .PublishedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
 
         .DeletedDate = dr.DeletedDate
         .Deleted = dr.Deleted
         .DeletedById = dr.DeletedBy
         .DeletedRefNodeId = dr.DeletedRefNodeId
         .DeletedRefNodeType = CType(dr.DeletedNodeType, Enums.NodeType)
-        .DeletedBy = Users.UserInformation.LoadById(Me.Provider, dr.DeletedBy, "")
+        .DeletedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.DeletedBy, "")
 
         .ReadOnlyExtension = dr.ReadOnlyExtension
         .TypeName = dr.TypeName
@@ -484,7 +484,7 @@ Namespace Model.Providers.Database
 
           ' Same deleted-path shortening as for attachments: the summary is replaced by the stored
           ' path and then trimmed.
-          .Summary = PathElement.GetPathString(DatabaseProvider, .Id, Enums.NodeType.SingleDocument, False, False)
+          .Summary = GartaNia.Fundamentals.Model.PathElement.GetPathString(DatabaseProvider, .Id, Enums.NodeType.SingleDocument, False, False)
 
           ' remove root folder and all subfolders from link (Document type) / template type (Docutype)
           If Model.Nodes.TemplateBase.IsTempleteFolderType(.DeletedRefNodeType) Then
@@ -543,13 +543,13 @@ Namespace Model.Providers.Database
         .ParentType = CType(dr.NodeType, Enums.NodeType)
         .DisplayName = dr.Title
         .CheckedOutToId = dr.CheckOutTo
-        .CheckedOutTo = Users.UserInformation.LoadById(Me.Provider, dr.CheckOutTo)
+        .CheckedOutTo = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.CheckOutTo)
         .Extension = dr.Extension
         .Created = dr.Created
-        .CreatedBy_Name = Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+        .CreatedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
         .CreatedBy_Id = dr.CreatedBy
         .LastEdited = dr.LastEdited
-        .LastEditedBy_Name = Users.UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+        .LastEditedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
         .LastEditedBy_Id = dr.LastEditedBy
         .Type = Enums.NodeType.SingleDocument
         If String.IsNullOrEmpty(dr.Description) Then
@@ -563,14 +563,14 @@ Namespace Model.Providers.Database
         .Number = dr.Number
         .Published = dr.Published
         .PublishedBy = dr.PublishedBy
-        .PublishedBy_Name = Users.UserInformation.LoadById(Me.Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
+        .PublishedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
 
         .DeletedDate = dr.DeletedDate
         .Deleted = dr.Deleted
         .DeletedById = dr.DeletedBy
         .DeletedRefNodeId = dr.DeletedRefNodeId
         .DeletedRefNodeType = CType(dr.DeletedNodeType, Enums.NodeType)
-        .DeletedBy = Users.UserInformation.LoadById(Me.Provider, dr.DeletedBy, "")
+        .DeletedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.DeletedBy, "")
 
         .ReadOnlyExtension = dr.ReadOnlyExtension
         .TypeName = dr.TypeName
@@ -582,7 +582,7 @@ Namespace Model.Providers.Database
         If .Deleted Then
 
           ' Same deleted-path shortening as in the other template and attachment fills.
-          .Summary = PathElement.GetPathString(DatabaseProvider, .Id, Enums.NodeType.SingleDocument, False, False)
+          .Summary = GartaNia.Fundamentals.Model.PathElement.GetPathString(DatabaseProvider, .Id, Enums.NodeType.SingleDocument, False, False)
 
           ' remove root folder and all subfolders from link (Document type) / template type (Docutype)
           If Model.Nodes.TemplateBase.IsTempleteFolderType(.DeletedRefNodeType) Then

@@ -46,16 +46,16 @@ Namespace Model.Providers.Database
 				.ParentType = dr.NodeType
 				.DisplayName = dr.Title
 				.CheckedOutToId = dr.CheckOutTo
-				.CheckedOutTo = Users.UserInformation.LoadById(Me.Provider, dr.CheckOutTo)
+				.CheckedOutTo = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.CheckOutTo)
 				.Extension = dr.Extension
 
 				'#UserAndGroupManagement
 				.Created = dr.Created
-				.CreatedBy_Name = Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+				.CreatedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
 				.CreatedBy_Id = dr.CreatedBy
 
 				.LastEdited = dr.LastEdited
-				.LastEditedBy_Name = Users.UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+				.LastEditedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
 				.LastEditedBy_Id = dr.LastEditedBy
 
 				.Type = GartaNia.Fundamentals.Enums.NodeType.Document
@@ -78,7 +78,7 @@ Namespace Model.Providers.Database
 
 				'#98155
 				.PublishedBy = dr.PublishedBy
-				.PublishedBy_Name = Users.UserInformation.LoadById(Me.Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
+				.PublishedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
 
 				' Any nonzero value counts as offline, including negative ones.
 				.IsOffline = dr.IsOffline <> 0
@@ -89,10 +89,10 @@ Namespace Model.Providers.Database
 				.Deleted = dr.Deleted
 
 				.DeletedById = dr.DeletedBy
-				.DeletedBy_Name = Users.UserInformation.LoadById(Me.Provider, dr.DeletedBy, dr.DeletedBy_Name).DisplayName
+				.DeletedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.DeletedBy, dr.DeletedBy_Name).DisplayName
 				.DeletedRefNodeId = dr.DeletedRefNodeId
 				.DeletedRefNodeType = dr.DeletedNodeType
-				.DeletedBy = Users.UserInformation.LoadById(Me.Provider, dr.DeletedBy, "")
+				.DeletedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.DeletedBy, "")
 
 				.ReadOnlyExtension = dr.ReadOnlyExtension
 				.TypeName = dr.TypeName
@@ -112,7 +112,7 @@ Namespace Model.Providers.Database
 				' This overwrites the Summary set from Description above. It must stay after
 				' Deleted and DeletedRefNodeType are assigned.
 				If .Deleted Then
-					.Summary = PathElement.GetPathString(DatabaseProvider, .Id, Enums.NodeType.Document, False, False)
+					.Summary = GartaNia.Fundamentals.Model.PathElement.GetPathString(DatabaseProvider, .Id, Enums.NodeType.Document, False, False)
 					If Model.Nodes.TemplateBase.IsTempleteFolderType(.DeletedRefNodeType) Then
 						' Ids 0 and -1 get fixed label texts instead of a path location.
 						If .DeletedRefNodeId = 0 Then
@@ -203,11 +203,11 @@ Namespace Model.Providers.Database
 				.ParentId = dr.RefNodeId
 
 				.Created = dr.Created
-				.CreatedBy_Name = Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+				.CreatedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
 				.CreatedBy_Id = dr.CreatedBy
 
 				.LastEdited = dr.LastEdited
-				.LastEditedBy_Name = Users.UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+				.LastEditedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
 				.LastEditedBy_Id = dr.LastEditedBy
 
 
@@ -233,7 +233,7 @@ Namespace Model.Providers.Database
 
 				'Optimized folder structure only
 				If .Discarded OrElse .AutomaticDiscardingConflict Then
-					.Description = PathElement.GetPathString(DatabaseProvider, .Id, Enums.NodeType.Folder, False, False)
+					.Description = GartaNia.Fundamentals.Model.PathElement.GetPathString(DatabaseProvider, .Id, Enums.NodeType.Folder, False, False)
 					' Drops the first path segment. A path without a backslash is kept whole,
 					' because IndexOf returns -1 and the start becomes 0.
 					.Description = .Description.Substring(.Description.IndexOf("\") + 1)
@@ -293,16 +293,16 @@ Namespace Model.Providers.Database
 				.ParentType = dr.NodeType
 				.DisplayName = dr.Title
 				.CheckedOutToId = dr.CheckOutTo
-				.CheckedOutTo = Users.UserInformation.LoadById(Me.Provider, dr.CheckOutTo)
+				.CheckedOutTo = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.CheckOutTo)
 				.Extension = dr.Extension
 
 				'#UserAndGroupManagement
 				.Created = dr.Created
-				.CreatedBy_Name = Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+				.CreatedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
 				.CreatedBy_Id = dr.CreatedBy
 
 				.LastEdited = dr.LastEdited
-				.LastEditedBy_Name = Users.UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+				.LastEditedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
 				.LastEditedBy_Id = dr.LastEditedBy
 
 				.Type = GartaNia.Fundamentals.Enums.NodeType.Document
@@ -312,7 +312,7 @@ Namespace Model.Providers.Database
 				' Discarded is not assigned in this method. Its current value on the object
 				' decides the branch.
 				If (.Discarded) Then
-					.Summary = PathElement.GetPathString(DatabaseProvider, .Id, Enums.NodeType.Document, False, False)
+					.Summary = GartaNia.Fundamentals.Model.PathElement.GetPathString(DatabaseProvider, .Id, Enums.NodeType.Document, False, False)
 					' Drops the first path segment. A path without a backslash is kept whole.
 					.Summary = .Summary.Substring(.Summary.IndexOf("\") + 1)
 					If .Summary.LastIndexOf("\") > 0 Then
@@ -341,7 +341,7 @@ Namespace Model.Providers.Database
 
 				'#98155
 				.PublishedBy = dr.PublishedBy
-				.PublishedBy_Name = Users.UserInformation.LoadById(Me.Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
+				.PublishedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
 
 				.IsOffline = dr.IsOffline
 				.PathToPreview = dr.PathToPreview
@@ -352,7 +352,7 @@ Namespace Model.Providers.Database
 				.DeletedById = dr.DeletedBy
 				.DeletedRefNodeId = dr.DeletedRefNodeId
 				.DeletedRefNodeType = dr.DeletedNodeType
-				.DeletedBy = Users.UserInformation.LoadById(Me.Provider, dr.DeletedBy, "")
+				.DeletedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.DeletedBy, "")
 				.ReadOnlyExtension = dr.ReadOnlyExtension
 				.TypeName = dr.TypeName
 				.HasNotes = dr.HasNotes
@@ -372,7 +372,7 @@ Namespace Model.Providers.Database
 				' Runs after the Discarded branch. For an item that is also deleted, this
 				' deleted-location text replaces the discarded one.
 				If .Deleted Then
-					.Summary = PathElement.GetPathString(DatabaseProvider, .Id, Enums.NodeType.Document, False, False)
+					.Summary = GartaNia.Fundamentals.Model.PathElement.GetPathString(DatabaseProvider, .Id, Enums.NodeType.Document, False, False)
 					If Model.Nodes.TemplateBase.IsTempleteFolderType(.DeletedRefNodeType) Then
 						' Ids 0 and -1 get fixed label texts instead of a path location.
 						If .DeletedRefNodeId = 0 Then

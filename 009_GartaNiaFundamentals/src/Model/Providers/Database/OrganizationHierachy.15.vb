@@ -42,10 +42,10 @@ Namespace Model.Providers.Database
                     .Number = dr.Number
                     .DisplayName = Organization.OUItemNameFormatter.GetFileName(.Title, .Number, .DisplayNamePattern)
                     .Created = dr.Created
-                    .CreatedBy_Name = Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+                    .CreatedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
                     .CreatedBy_Id = dr.CreatedBy
                     .LastEdited = dr.LastEdited
-                    .LastEditedBy_Name = Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+                    .LastEditedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
                     .LastEditedBy_Id = dr.LastEditedBy
                     .Type = NodeType.File
                     .AutomaticDiscardingState = dr.AutomaticDiscardingState
@@ -55,7 +55,7 @@ Namespace Model.Providers.Database
                     ' assignment must stay above this check. A conflicting file shows its location
                     ' as the summary instead of the stored one.
                     If .Discarded OrElse .AutomaticDiscardingConflict Then
-                        .Summary = PathElement.GetPathString(Me.DatabaseProvider, .Id, NodeType.File, Nothing, Nothing)
+                        .Summary = GartaNia.Fundamentals.Model.PathElement.GetPathString(Me.DatabaseProvider, .Id, NodeType.File, Nothing, Nothing)
                         ' Drops everything up to and including the first backslash. With no
                         ' backslash, IndexOf gives -1, so Substring(0) keeps the whole string.
                         .Summary = .Summary.Substring(.Summary.IndexOf("\") + 1)
@@ -107,10 +107,10 @@ Namespace Model.Providers.Database
                     .ParentType = dr.ParentType
                     .ParentId = dr.ParentId
                     .Created = dr.Created
-                    .CreatedBy_Name = Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+                    .CreatedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
                     .CreatedBy_Id = dr.CreatedBy
                     .LastEdited = dr.LastEdited
-                    .LastEditedBy_Name = Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+                    .LastEditedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
                     .LastEditedBy_Id = dr.LastEditedBy
                     .Type = NodeType.FileFolder
                     .IsOffline = dr.IsOffline
@@ -127,7 +127,7 @@ Namespace Model.Providers.Database
                     ' Same rule as for files. Here the location goes into Description, because
                     ' folders show that field.
                     If .Discarded OrElse .AutomaticDiscardingConflict Then
-                        .Description = PathElement.GetPathString(Me.DatabaseProvider, .Id, NodeType.FileFolder, Nothing, Nothing)
+                        .Description = GartaNia.Fundamentals.Model.PathElement.GetPathString(Me.DatabaseProvider, .Id, NodeType.FileFolder, Nothing, Nothing)
                         .Description = .Description.Substring(.Description.IndexOf("\") + 1)
                         If .Description.LastIndexOf("\") > 0 Then .Description = .Description.Substring(0, .Description.LastIndexOf("\") - 1)
                         If .Description.LastIndexOf("\") > 0 Then .Description = .Description.Substring(0, .Description.LastIndexOf("\"))
@@ -169,20 +169,20 @@ Namespace Model.Providers.Database
                     .ParentType = dr.ParentType
                     .DisplayName = dr.Title
                     .CheckedOutToId = dr.CheckOutTo
-                    .CheckedOutTo = Users.UserInformation.LoadById(Provider, dr.CheckOutTo)
+                    .CheckedOutTo = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CheckOutTo)
                     .Extension = dr.Extension
                     .Created = dr.Created
-                    .CreatedBy_Name = Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+                    .CreatedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
                     .CreatedBy_Id = dr.CreatedBy
                     .LastEdited = dr.LastEdited
-                    .LastEditedBy_Name = Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+                    .LastEditedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
                     .LastEditedBy_Id = dr.LastEditedBy
                     .Type = NodeType.Document
                     .AutomaticDiscardingState = dr.AutomaticDiscardingState
                     ' Documents test only Discarded. AutomaticDiscardingConflict is neither read
                     ' nor set for them.
                     If .Discarded Then
-                        .Summary = PathElement.GetPathString(Me.DatabaseProvider, .Id, NodeType.Document, Nothing, Nothing)
+                        .Summary = GartaNia.Fundamentals.Model.PathElement.GetPathString(Me.DatabaseProvider, .Id, NodeType.Document, Nothing, Nothing)
                         .Summary = .Summary.Substring(.Summary.IndexOf("\") + 1)
                         If .Summary.LastIndexOf("\") > 0 Then .Summary = .Summary.Substring(0, .Summary.LastIndexOf("\") - 1)
                         If .Summary.LastIndexOf("\") > 0 Then .Summary = .Summary.Substring(0, .Summary.LastIndexOf("\"))
@@ -204,7 +204,7 @@ Namespace Model.Providers.Database
                     .Number = dr.Number
                     .Published = dr.Published
                     .PublishedBy = dr.PublishedBy
-                    .PublishedBy_Name = Users.UserInformation.LoadById(Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
+                    .PublishedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
                     .IsOffline = dr.IsOffline
                     .PathToPreview = dr.PathToPreview
                     .PathToThumbnail = dr.PathToThumbnail
@@ -214,7 +214,7 @@ Namespace Model.Providers.Database
                     .DeletedById = dr.DeletedBy
                     .DeletedRefNodeId = dr.DeletedRefNodeId
                     .DeletedRefNodeType = dr.DeletedNodeType
-                    .DeletedBy = Users.UserInformation.LoadById(Provider, dr.DeletedBy, "")
+                    .DeletedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.DeletedBy, "")
                     .ReadOnlyExtension = dr.ReadOnlyExtension
                     .TypeName = dr.TypeName
                     .HasNotes = dr.HasNotes
@@ -231,10 +231,10 @@ Namespace Model.Providers.Database
                     ' This runs after the discarded check above. For a document that is both
                     ' deleted and discarded, the deleted location wins.
                     If .Deleted Then
-                        .Summary = PathElement.GetPathString(Me.DatabaseProvider, .Id, NodeType.Document, Nothing, Nothing)
+                        .Summary = GartaNia.Fundamentals.Model.PathElement.GetPathString(Me.DatabaseProvider, .Id, NodeType.Document, Nothing, Nothing)
                         ' Ids 0 and -1 map to fixed labels rather than a path. Any other id has
                         ' the path cut back twice.
-                        If Nodes.TemplateBase.IsTempleteFolderType(.DeletedRefNodeType) Then
+                        If GartaNia.Fundamentals.Model.Nodes.TemplateBase.IsTempleteFolderType(.DeletedRefNodeType) Then
                             If .DeletedRefNodeId = 0 Then
                                 .Summary = Label.GetLabel("@General_Global", DatabaseProvider)
                             ElseIf .DeletedRefNodeId = -1 Then
@@ -261,7 +261,7 @@ Namespace Model.Providers.Database
 
                     ' A FileId of -1 marks a custom template. Any other FileId is treated as a
                     ' plain document.
-                    If .FileId = -1 Then .DocumentUsageType = Document.DocumentUsageTypes.CustomTemplate Else .DocumentUsageType = Document.DocumentUsageTypes.Document
+                    If .FileId = -1 Then .DocumentUsageType = GartaNia.Fundamentals.Model.HierachyItems.Organization.Document.DocumentUsageTypes.CustomTemplate Else .DocumentUsageType = GartaNia.Fundamentals.Model.HierachyItems.Organization.Document.DocumentUsageTypes.Document
                     .MailListId = dr.MailListId
                     .CheckOutDate = dr.CheckOutDate
                     .DocumentType = dr.Type
@@ -269,7 +269,7 @@ Namespace Model.Providers.Database
                     ' Must stay after the FileId rule, because it overrides it. A Document-type
                     ' item whose parent is a Document becomes a merge source template.
                     If dr.Type = CType(GartaNia.Fundamentals.Enums.DocumentType.Document, Integer) AndAlso .ParentType = NodeType.Document Then
-                        .DocumentUsageType = Document.DocumentUsageTypes.MergeSourceTemplate
+                        .DocumentUsageType = GartaNia.Fundamentals.Model.HierachyItems.Organization.Document.DocumentUsageTypes.MergeSourceTemplate
                     End If
 
                     .StatusId = dr.Status
@@ -330,20 +330,20 @@ Namespace Model.Providers.Database
         ''' Fills an existing Document from a template-archive row and does not create one. The id
         ''' comes from DocumentId, and the parent from RefNodeId and NodeType.
         ''' </summary>
-        Private Overloads Sub FillProperties(ObjectData As Document, dr As OrganizationHierachy_LoadTemplateArchiveDocumentsByParent)
+        Private Overloads Sub FillProperties(ObjectData As HierachyItems.Organization.Document, dr As OrganizationHierachy_LoadTemplateArchiveDocumentsByParent)
             With ObjectData
                 .Id = dr.DocumentId
                 .ParentId = dr.RefNodeId
                 .ParentType = dr.NodeType
                 .DisplayName = dr.Title
                 .CheckedOutToId = dr.CheckOutTo
-                .CheckedOutTo = Users.UserInformation.LoadById(Provider, dr.CheckOutTo)
+                .CheckedOutTo = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CheckOutTo)
                 .Extension = dr.Extension
                 .Created = dr.Created
-                .CreatedBy_Name = Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+                .CreatedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
                 .CreatedBy_Id = dr.CreatedBy
                 .LastEdited = dr.LastEdited
-                .LastEditedBy_Name = Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+                .LastEditedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
                 .LastEditedBy_Id = dr.LastEditedBy
                 .Type = NodeType.Document
                 ' A non-empty Description takes precedence over the stored Summary.
@@ -356,7 +356,7 @@ Namespace Model.Providers.Database
                 .Number = dr.Number
                 .Published = dr.Published
                 .PublishedBy = dr.PublishedBy
-                .PublishedBy_Name = Users.UserInformation.LoadById(Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
+                .PublishedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
                 ' The row's value is converted with CBool before use.
                 .IsOffline = CBool(dr.IsOffline)
                 .PathToPreview = dr.PathToPreview
@@ -369,7 +369,7 @@ Namespace Model.Providers.Database
                 ' The row value is converted to NodeType so the template-folder check below can
                 ' test it.
                 .DeletedRefNodeType = CType(dr.DeletedNodeType, NodeType)
-                .DeletedBy = Users.UserInformation.LoadById(Provider, dr.DeletedBy, "")
+                .DeletedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.DeletedBy, "")
                 .ReadOnlyExtension = dr.ReadOnlyExtension
                 .TypeName = dr.TypeName
                 .HasNotes = dr.HasNotes
@@ -387,7 +387,7 @@ Namespace Model.Providers.Database
                 If .Deleted Then
                     ' Here the path is requested with both flags False. The overload above passes
                     ' Nothing.
-                    .Summary = PathElement.GetPathString(Me.DatabaseProvider, .Id, NodeType.Document, False, False)
+                    .Summary = GartaNia.Fundamentals.Model.PathElement.GetPathString(Me.DatabaseProvider, .Id, NodeType.Document, False, False)
                     If Model.Nodes.TemplateBase.IsTempleteFolderType(.DeletedRefNodeType) Then
                         ' Each listed id maps to its own label key. Ids not listed fall through to
                         ' trimming the path.
@@ -441,7 +441,7 @@ Namespace Model.Providers.Database
 
                 ' A FileId of -1 marks a custom template. Any other FileId is treated as a plain
                 ' document.
-                If .FileId = -1 Then .DocumentUsageType = Document.DocumentUsageTypes.CustomTemplate Else .DocumentUsageType = Document.DocumentUsageTypes.Document
+                If .FileId = -1 Then .DocumentUsageType = GartaNia.Fundamentals.Model.HierachyItems.Organization.Document.DocumentUsageTypes.CustomTemplate Else .DocumentUsageType = GartaNia.Fundamentals.Model.HierachyItems.Organization.Document.DocumentUsageTypes.Document
                 .MailListId = dr.MailListId
                 .ParentFileIsLocked = dr.ParentFileIsLocked
             End With
@@ -451,17 +451,17 @@ Namespace Model.Providers.Database
         ''' Fills an existing FileFolder from a folder-by-parent row and does not create one. The
         ''' parentType argument decides only whether Summary is set.
         ''' </summary>
-        Private Overloads Sub FillProperties(ObjectData As FileFolder, dr As OrganizationHierachy_LoadFileFoldersByParent, parentType As NodeType)
+        Private Overloads Sub FillProperties(ObjectData As HierachyItems.Organization.FileFolder, dr As OrganizationHierachy_LoadFileFoldersByParent, parentType As NodeType)
             With ObjectData
                 .Id = dr.FolderID
                 .DisplayName = dr.Name
                 .ParentType = dr.NodeType
                 .ParentId = dr.RefNodeId
                 .Created = dr.Created
-                .CreatedBy_Name = Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+                .CreatedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
                 .CreatedBy_Id = dr.CreatedBy
                 .LastEdited = dr.LastEdited
-                .LastEditedBy_Name = Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+                .LastEditedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
                 .LastEditedBy_Id = dr.LastEditedBy
                 .Type = NodeType.FileFolder
                 ' The row's value is converted with CBool before use.
@@ -494,7 +494,7 @@ Namespace Model.Providers.Database
                 .HasChildFolders = dr.HasChildFolders
                 ' A location path is built only for folders shown under MyDesk. Other callers
                 ' leave Summary as it was.
-                If parentType = NodeType.MyDesk Then .Summary = PathElement.GetPathString(Me.Provider, .Id, .Type, True, True)
+                If parentType = NodeType.MyDesk Then .Summary = GartaNia.Fundamentals.Model.PathElement.GetPathString(Me.Provider, .Id, .Type, True, True)
                 .AutomaticDiscardingState = dr.AutomaticDiscardingState
             End With
         End Sub

@@ -285,15 +285,15 @@ Partial Public Class OrganizationHierachy
                 ' For deleted documents the Summary set above is replaced by the document's path.
                 ' The branches below then cut that path down to the location the document was
                 ' deleted from.
-                .Summary = PathElement.GetPathString(DatabaseProvider, .Id, NodeType.Document, False)
+                .Summary = GartaNia.Fundamentals.Model.PathElement.GetPathString(DatabaseProvider, .Id, NodeType.Document, False)
 
-                If Nodes.TemplateBase.IsTempleteFolderType(.DeletedRefNodeType) Then
+                If GartaNia.Fundamentals.Model.Nodes.TemplateBase.IsTempleteFolderType(.DeletedRefNodeType) Then
                     ' Template folders use the parent id as a marker. 0 shows the global label, -1
                     ' shows the mail-templates label, and any other id shows a trimmed path.
                     If .DeletedRefNodeId = 0 Then
-                        .Summary = GetLabel("@General_Global", DatabaseProvider)
+                        .Summary = GartaNia.Fundamentals.Label.GetLabel("@General_Global", DatabaseProvider)
                     ElseIf .DeletedRefNodeId = -1 Then
-                        .Summary = GetLabel("@General_MailTemplates", DatabaseProvider)
+                        .Summary = GartaNia.Fundamentals.Label.GetLabel("@General_MailTemplates", DatabaseProvider)
                     Else
                         ' Two trims remove the last two segments. For example, "A\B\C\Doc" becomes
                         ' "A\B\C" and then "A\B". The LastIndexOf > 0 tests skip a backslash at
@@ -418,7 +418,7 @@ Partial Public Class OrganizationHierachy
                 Dim Path As GartaNiaObjectList(Of PathElement) = PathElement.GetPath(DatabaseProvider, .Id, NodeType.Document)
                 If Path IsNot Nothing AndAlso Path.Count > 0 Then
                     For i = 0 To Path.Count - 1
-                        Dim pathItem As PathElement = Path(i)
+                        Dim pathItem As GartaNia.Fundamentals.Model.PathElement = Path(i)
                         ' The first path element is left out unless it is the general archive. For
                         ' example, with elements Root, A, B and a Root that is not the general
                         ' archive, the path is "A\B". If Root is the general archive, the path is
@@ -461,12 +461,12 @@ Partial Public Class OrganizationHierachy
             ' no mail-list parts.
             .DailyMailUsersString = String.Empty
             .DailyMailGroupsString = String.Empty
-            Dim documentMailListParts As GartaNiaObjectList(Of MailList.DocumentMailListPart) = MailList.DocumentMailListPart.LoadDailyMailByDocumentId(DatabaseProvider, .Id)
+            Dim documentMailListParts As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MailList.DocumentMailListPart) = MailList.DocumentMailListPart.LoadDailyMailByDocumentId(DatabaseProvider, .Id)
             If documentMailListParts IsNot Nothing AndAlso documentMailListParts.Count > 0 Then
 
-                Dim documentMailListPartsUsersOnly As GartaNiaObjectList(Of MailList.DocumentMailListPart) = MailList.DocumentMailListPart.GetAssignedUsersParts(documentMailListParts)
+                Dim documentMailListPartsUsersOnly As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MailList.DocumentMailListPart) = MailList.DocumentMailListPart.GetAssignedUsersParts(documentMailListParts)
                 If documentMailListPartsUsersOnly IsNot Nothing AndAlso documentMailListPartsUsersOnly.Count > 0 Then
-                    For Each part As MailList.DocumentMailListPart In documentMailListPartsUsersOnly
+                    For Each part As GartaNia.Fundamentals.Model.MailList.DocumentMailListPart In documentMailListPartsUsersOnly
                         ' Each user name is followed by "; ". The trailing pair is removed below.
                         .DailyMailUsersString &= String.Concat(part.DisplayName, "; ")
                     Next
@@ -477,7 +477,7 @@ Partial Public Class OrganizationHierachy
 
                 ' Only one group part is taken, so the groups string holds a single display name
                 ' or stays empty.
-                Dim documentMailListPartsGroupOnly As MailList.DocumentMailListPart = MailList.DocumentMailListPart.GetAssignedGroupPart(documentMailListParts)
+                Dim documentMailListPartsGroupOnly As GartaNia.Fundamentals.Model.MailList.DocumentMailListPart = MailList.DocumentMailListPart.GetAssignedGroupPart(documentMailListParts)
                 If documentMailListPartsGroupOnly IsNot Nothing Then .DailyMailGroupsString = documentMailListPartsGroupOnly.DisplayName
 
             End If

@@ -219,8 +219,8 @@ Namespace Model.Providers.Database
             ' Both dates are normalised and then converted to UTC before the Date parameters drop
             ' the time part. A local value can therefore land on another day. For example, 00:00
             ' local at UTC+2 becomes 22:00 of the previous day, so the previous date is sent.
-            dateFrom = General.CorrectDateToDBDate(dateFrom).ToUniversalTime()
-            dateTo = General.CorrectDateToDBDate(dateTo).ToUniversalTime()
+            dateFrom = GartaNia.Fundamentals.General.CorrectDateToDBDate(dateFrom).ToUniversalTime()
+            dateTo = GartaNia.Fundamentals.General.CorrectDateToDBDate(dateTo).ToUniversalTime()
 
             Dim sql As SqlConnection = New SqlConnection(DatabaseProvider.ConnectionString)
             Dim cmd As SqlCommand = New SqlCommand("OrganizationHierachy_LoadDocumentsByMailListTypeId", sql)
@@ -270,7 +270,7 @@ Namespace Model.Providers.Database
             Return tempList
         End Function
 
-        Private Overloads Sub FillProperties(ByVal ObjectData As Document, ByVal dr As OrganizationHierachy_LoadFavouriteTemplates)
+        Private Overloads Sub FillProperties(ByVal ObjectData As HierachyItems.Organization.Document, ByVal dr As OrganizationHierachy_LoadFavouriteTemplates)
             With ObjectData
                 .Id = dr.DocumentId
                 ' Favourite templates are not read from a tree node, so every item gets the same
@@ -282,10 +282,10 @@ Namespace Model.Providers.Database
                 .CheckedOutTo = UserInformation.LoadById(Provider, dr.CheckOutTo)
                 .Extension = dr.Extension
                 .Created = dr.Created
-                .CreatedBy_Name = UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+                .CreatedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
                 .CreatedBy_Id = dr.CreatedBy
                 .LastEdited = dr.LastEdited
-                .LastEditedBy_Name = UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+                .LastEditedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
                 .LastEditedBy_Id = dr.LastEditedBy
                 .Type = NodeType.Document
                 .Description = dr.Description
@@ -303,7 +303,7 @@ Namespace Model.Providers.Database
                 .Number = dr.Number
                 .Published = dr.Published
                 .PublishedBy = dr.PublishedBy
-                .PublishedBy_Name = UserInformation.LoadById(Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
+                .PublishedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
                 .PathToPreview = dr.PathToPreview
                 .PathToThumbnail = dr.PathToThumbnail
                 .ImageSize = dr.ImageSize
@@ -312,7 +312,7 @@ Namespace Model.Providers.Database
                 .TypeName = dr.TypeName
                 .DocumentTypeId = dr.DocumentTypeId
 
-                .DocumentUsageType = Document.DocumentUsageTypes.CustomTemplate
+                .DocumentUsageType = GartaNia.Fundamentals.Model.HierachyItems.Organization.Document.DocumentUsageTypes.CustomTemplate
 
                 .IsShortCut = False
                 .CanDelete = dr.CanDelete
@@ -363,7 +363,7 @@ Namespace Model.Providers.Database
             Return tempList
         End Function
 
-        Private Overloads Sub FillProperties(ByVal ObjectData As Document, ByVal dr As OrganizationHierachy_LoadFavouritePhraseLibraryTemplates)
+        Private Overloads Sub FillProperties(ByVal ObjectData As HierachyItems.Organization.Document, ByVal dr As OrganizationHierachy_LoadFavouritePhraseLibraryTemplates)
             With ObjectData
                 .Id = dr.DocumentId
                 .ParentId = dr.RefNodeId
@@ -375,10 +375,10 @@ Namespace Model.Providers.Database
                 .CheckedOutTo = UserInformation.LoadById(Provider, dr.CheckOutTo)
                 .Extension = dr.Extension
                 .Created = dr.Created
-                .CreatedBy_Name = UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+                .CreatedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
                 .CreatedBy_Id = dr.CreatedBy
                 .LastEdited = dr.LastEdited
-                .LastEditedBy_Name = UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+                .LastEditedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
                 .LastEditedBy_Id = dr.LastEditedBy
                 .Type = NodeType.Document
                 .Description = dr.Description
@@ -393,7 +393,7 @@ Namespace Model.Providers.Database
                 .Number = dr.Number
                 .Published = dr.Published
                 .PublishedBy = dr.PublishedBy
-                .PublishedBy_Name = UserInformation.LoadById(Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
+                .PublishedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
                 .PathToPreview = dr.PathToPreview
                 .PathToThumbnail = dr.PathToThumbnail
                 .ImageSize = dr.ImageSize
@@ -402,7 +402,7 @@ Namespace Model.Providers.Database
                 .TypeName = dr.TypeName
                 .DocumentTypeId = dr.DocumentTypeId
 
-                .DocumentUsageType = Document.DocumentUsageTypes.CustomTemplate
+                .DocumentUsageType = GartaNia.Fundamentals.Model.HierachyItems.Organization.Document.DocumentUsageTypes.CustomTemplate
 
                 .IsShortCut = False
                 .CanDelete = dr.CanDelete
@@ -460,7 +460,7 @@ Namespace Model.Providers.Database
             Try
                 dr = New OrganizationHierachy_LoadTemplatesByParent(OrganizationHierachy_LoadTemplatesByParent_DR(parentId, parentType, loadOnlyPublishedTemplates, loadOnlyDocx))
                 While dr.Read
-                    Dim i As New Document(DatabaseProvider)
+                    Dim i As New GartaNia.Fundamentals.Model.Document(DatabaseProvider)
                     FillProperties(i, dr)
                     ' FillProperties for this reader never sets IsShortCut, so it is set here for
                     ' every row.
@@ -478,7 +478,7 @@ Namespace Model.Providers.Database
         ''' Deleted rows get their deletion details and a location summary. FileId decides between
         ''' template and document usage.
         ''' </summary>
-        Private Overloads Sub FillProperties(ByVal ObjectData As Document, ByVal dr As OrganizationHierachy_LoadTemplatesByParent)
+        Private Overloads Sub FillProperties(ByVal ObjectData As HierachyItems.Organization.Document, ByVal dr As OrganizationHierachy_LoadTemplatesByParent)
             With ObjectData
                 .Id = dr.DocumentId
                 .ParentId = dr.RefNodeId
@@ -489,10 +489,10 @@ Namespace Model.Providers.Database
                 .CheckedOutTo = UserInformation.LoadById(Provider, dr.CheckOutTo)
                 .Extension = dr.Extension
                 .Created = dr.Created
-                .CreatedBy_Name = UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+                .CreatedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
                 .CreatedBy_Id = dr.CreatedBy
                 .LastEdited = dr.LastEdited
-                .LastEditedBy_Name = UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+                .LastEditedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
                 .LastEditedBy_Id = dr.LastEditedBy
                 .Type = NodeType.Document
                 .DefaultNameFormat = dr.DefaultNameFormat
@@ -508,7 +508,7 @@ Namespace Model.Providers.Database
                 .Number = dr.Number
                 .Published = dr.Published
                 .PublishedBy = dr.PublishedBy
-                .PublishedBy_Name = UserInformation.LoadById(Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
+                .PublishedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
                 .PathToPreview = dr.PathToPreview
                 .PathToThumbnail = dr.PathToThumbnail
                 .ImageSize = dr.ImageSize
@@ -519,7 +519,7 @@ Namespace Model.Providers.Database
                 ' This is also unchecked: any integer in DeletedNodeType is accepted as a
                 ' NodeType.
                 .DeletedRefNodeType = CType(dr.DeletedNodeType, NodeType)
-                .DeletedBy = UserInformation.LoadById(Provider, dr.DeletedBy, "")
+                .DeletedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.DeletedBy, "")
                 .ReadOnlyExtension = dr.ReadOnlyExtension
                 .TypeName = dr.TypeName
                 .Link = dr.Link
@@ -529,7 +529,7 @@ Namespace Model.Providers.Database
                 ' For a deleted item, Summary is replaced by its former location, built from the
                 ' node path. This overrides the Description/Summary value set above.
                 If .Deleted Then
-                    .Summary = PathElement.GetPathString(DatabaseProvider, .Id, NodeType.Document, False, False)
+                    .Summary = GartaNia.Fundamentals.Model.PathElement.GetPathString(DatabaseProvider, .Id, NodeType.Document, False, False)
                     ' The folder type of the former parent decides which trimming applies below.
                     If TemplateBase.IsTempleteFolderType(.DeletedRefNodeType) = True Then
                         If .DeletedRefNodeId = 0 Then ' Global Template
@@ -559,10 +559,10 @@ Namespace Model.Providers.Database
                 ' A FileId of -1 marks a custom template. DocumentType is set only in this branch;
                 ' other rows keep whatever the Document already holds.
                 If .FileId = -1 Then
-                    .DocumentUsageType = Document.DocumentUsageTypes.CustomTemplate
-                    .DocumentType = DocumentType.Template
+                    .DocumentUsageType = GartaNia.Fundamentals.Model.HierachyItems.Organization.Document.DocumentUsageTypes.CustomTemplate
+                    .DocumentType = Enums.DocumentType.Template
                 Else
-                    .DocumentUsageType = Document.DocumentUsageTypes.Document
+                    .DocumentUsageType = GartaNia.Fundamentals.Model.HierachyItems.Organization.Document.DocumentUsageTypes.Document
                 End If
                 .MailListId = dr.MailListId
                 .CheckOutDate = dr.CheckOutDate

@@ -75,7 +75,7 @@ Namespace Model.Providers.Database
     ''' Maps one alert row onto a Document. Several steps below overwrite earlier values, so their
     ''' order matters.
     ''' </summary>
-    Private Overloads Sub FillProperties(ByVal ObjectData As Document, ByVal dr As OrganizationHierachy.OrganizationHierachy_LoadDocumentAlerts)
+    Private Overloads Sub FillProperties(ByVal ObjectData As HierachyItems.Organization.Document, ByVal dr As OrganizationHierachy.OrganizationHierachy_LoadDocumentAlerts)
       With ObjectData
 
         .Id = dr.DocumentId
@@ -83,14 +83,14 @@ Namespace Model.Providers.Database
         .ParentType = dr.NodeType
         .DisplayName = dr.Title
         .CheckedOutToId = dr.CheckOutTo 'CheckOutTo is an accountId i.e. a personId
-        .CheckedOutTo = Users.UserInformation.LoadById(Provider, dr.CheckOutTo)
+        .CheckedOutTo = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CheckOutTo)
         .Extension = dr.Extension
         .Created = dr.Created
-        .CreatedBy_Name = Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+        .CreatedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
         .CreatedBy_Id = dr.CreatedBy
         .LastEdited = dr.LastEdited
 
-        .LastEditedBy_Name = Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+        .LastEditedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
 
         .LastEditedBy_Id = dr.LastEditedBy
         .Type = NodeType.WorkingMaterialElement
@@ -110,7 +110,7 @@ Namespace Model.Providers.Database
         .Published = dr.Published
         .PublishedBy = dr.PublishedBy
 
-        .PublishedBy_Name = Users.UserInformation.LoadById(Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
+        .PublishedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
 
         ' The column is numeric, and any non-zero value counts as offline.
         .IsOffline = (dr.IsOffline <> 0)
@@ -122,7 +122,7 @@ Namespace Model.Providers.Database
         .DeletedById = dr.DeletedBy
         .DeletedRefNodeId = dr.DeletedRefNodeId
         .DeletedRefNodeType = dr.DeletedNodeType
-        .DeletedBy = Users.UserInformation.LoadById(Provider, dr.DeletedBy, "")
+        .DeletedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.DeletedBy, "")
 
         .ReadOnlyExtension = dr.ReadOnlyExtension
         .TypeName = dr.TypeName
@@ -145,9 +145,9 @@ Namespace Model.Providers.Database
 
           ' For deleted documents, Summary becomes the full path string, which is then trimmed
           ' below to show the former location.
-          .Summary = PathElement.GetPathString(DatabaseProvider, .Id, NodeType.WorkingMaterialElement, False, False)
+          .Summary = GartaNia.Fundamentals.Model.PathElement.GetPathString(DatabaseProvider, .Id, NodeType.WorkingMaterialElement, False, False)
 
-          If Nodes.TemplateBase.IsTempleteFolderType(.DeletedRefNodeType) Then
+          If GartaNia.Fundamentals.Model.Nodes.TemplateBase.IsTempleteFolderType(.DeletedRefNodeType) Then
 
             ' A reference id of 0 shows the global label and -1 the mail templates label instead
             ' of a path.
@@ -195,9 +195,9 @@ Namespace Model.Providers.Database
         ' A FileId of -1 marks a custom template. Every other value is treated as a regular
         ' document.
         If .FileId = -1 Then
-          .DocumentUsageType = Document.DocumentUsageTypes.CustomTemplate
+          .DocumentUsageType = GartaNia.Fundamentals.Model.HierachyItems.Organization.Document.DocumentUsageTypes.CustomTemplate
         Else
-          .DocumentUsageType = Document.DocumentUsageTypes.Document
+          .DocumentUsageType = GartaNia.Fundamentals.Model.HierachyItems.Organization.Document.DocumentUsageTypes.Document
         End If
         .MailListId = dr.MailListId
         .CheckOutDate = dr.CheckOutDate
@@ -208,7 +208,7 @@ Namespace Model.Providers.Database
         ' This must run after the FileId check so that it can override the usage type, and only
         ' for documents whose parent is a document.
         If dr.Type = Enums.DocumentType.MergeSourceTemplate AndAlso .ParentType = NodeType.WorkingMaterialElement Then
-          .DocumentUsageType = Document.DocumentUsageTypes.MergeSourceTemplate
+          .DocumentUsageType = GartaNia.Fundamentals.Model.HierachyItems.Organization.Document.DocumentUsageTypes.MergeSourceTemplate
         End If
 
         .StatusId = dr.Status
@@ -265,7 +265,7 @@ Namespace Model.Providers.Database
     ''' <summary>
     ''' Maps one file alert row onto a File.
     ''' </summary>
-    Private Overloads Sub FillProperties(ByVal ObjectData As File, ByVal dr As OrganizationHierachy.OrganizationHierachy_LoadFilesAlerts)
+    Private Overloads Sub FillProperties(ByVal ObjectData As HierachyItems.Organization.File, ByVal dr As OrganizationHierachy.OrganizationHierachy_LoadFilesAlerts)
 
       With ObjectData
 
@@ -279,11 +279,11 @@ Namespace Model.Providers.Database
         ' is built from them.
         .DisplayName = OUItemNameFormatter.GetFileName(.Title, .Number, .DisplayNamePattern)
         .Created = dr.Created
-        .CreatedBy_Name = Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+        .CreatedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
         .CreatedBy_Id = dr.CreatedBy
         .LastEdited = dr.LastEdited
 
-        .LastEditedBy_Name = Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+        .LastEditedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
         .LastEditedBy_Id = dr.LastEditedBy
 
         .Type = NodeType.FileElement
@@ -415,11 +415,11 @@ Namespace Model.Providers.Database
     ''' Computes custom column values for an organizational unit and replaces its CustomColumns with
     ''' clones that carry those values.
     ''' </summary>
-    Private Overloads Sub FillCustomColumnProperties(ByVal OU As OrganizationalUnit, columns As GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor), ByVal fieldNameType As Dictionary(Of String, Enums.Designer.BaseFieldType), ByVal dateFormat As String, ByVal timeFormat As String, ByVal explorerViewRowCount As Integer, ByVal localOffsetHoursSummer As Integer, ByVal localOffsetHoursWinter As Integer)
+    Private Overloads Sub FillCustomColumnProperties(ByVal OU As GartaNia.Fundamentals.Model.OrganizationalUnit, columns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor), ByVal fieldNameType As Dictionary(Of String, Enums.Designer.BaseFieldType), ByVal dateFormat As String, ByVal timeFormat As String, ByVal explorerViewRowCount As Integer, ByVal localOffsetHoursSummer As Integer, ByVal localOffsetHoursWinter As Integer)
 
       If columns IsNot Nothing Then
         Dim explorerColumnDescriptorResponse As New GartaNiaDictionary(Of Integer, String)
-        Dim explorerColumnDescriptors As New GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor)
+        Dim explorerColumnDescriptors As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
         For Each explorerColumnDescriptor In columns
           Dim fieldNameValue As New Dictionary(Of String, String)
           For Each field In explorerColumnDescriptor.Fields
@@ -456,11 +456,11 @@ Namespace Model.Providers.Database
     ''' <summary>
     ''' Same logic as the organizational unit overload, applied to a folder. Keep the two in step.
     ''' </summary>
-    Private Overloads Sub FillCustomColumnProperties(ByVal OUFolder As OrganizationalUnitFolder, columns As GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor), ByVal fieldNameType As Dictionary(Of String, Enums.Designer.BaseFieldType), ByVal dateFormat As String, ByVal timeFormat As String, ByVal explorerViewRowCount As Integer, ByVal localOffsetHoursSummer As Integer, ByVal localOffsetHoursWinter As Integer)
+    Private Overloads Sub FillCustomColumnProperties(ByVal OUFolder As GartaNia.Fundamentals.Model.HierachyItems.Organization.OrganizationalUnitFolder, columns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor), ByVal fieldNameType As Dictionary(Of String, Enums.Designer.BaseFieldType), ByVal dateFormat As String, ByVal timeFormat As String, ByVal explorerViewRowCount As Integer, ByVal localOffsetHoursSummer As Integer, ByVal localOffsetHoursWinter As Integer)
 
       If columns IsNot Nothing Then
         Dim explorerColumnDescriptorResponse As New GartaNiaDictionary(Of Integer, String)
-        Dim explorerColumnDescriptors As New GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor)
+        Dim explorerColumnDescriptors As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
         For Each explorerColumnDescriptor In columns
           Dim fieldNameValue As New Dictionary(Of String, String)
           For Each field In explorerColumnDescriptor.Fields

@@ -32,10 +32,10 @@ Namespace Model.Providers.Database
       Dim OU As HierachyItems.Organization.OrganizationItem = Nothing
       Dim doOnlyBuiltInFieldsPresent As Boolean = False
       Dim fieldNameTypes As New Dictionary(Of String, BaseFieldType)
-      Dim explorerColumns As GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor) = New GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor)()
-      Dim explorerSortingColumns As GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor) = New GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor)()
+      Dim explorerColumns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor) = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)()
+      Dim explorerSortingColumns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor) = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)()
       Dim explorerViewRowCount As Integer = 0
-      Dim metaFieldList As New GartaNiaObjectList(Of Field)
+      Dim metaFieldList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field)
       Dim builtInFieldList As GartaNiaObjectList(Of BuiltInField) = Nothing
       ' For types without column view, explorerColumns stays an empty list, so every custom-column
       ' branch below is skipped.
@@ -154,15 +154,15 @@ Namespace Model.Providers.Database
     ''' built in maps to an empty string. The form folder's CustomColumns and explorer response are
     ''' replaced only when columns is not Nothing.
     ''' </summary>
-    Private Sub FillCustomColumnPropertiesForFormFolder(ByVal formFolder As HierachyItems.Organization.FormFolder, ByVal columns As GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor), ByVal fieldNameType As Dictionary(Of String, BaseFieldType), ByVal dateFormat As String, ByVal timeFormat As String, ByVal explorerViewRowCount As Integer, ByVal localOffsetHoursSummer As Integer, ByVal localOffsetHoursWinter As Integer)
+    Private Sub FillCustomColumnPropertiesForFormFolder(ByVal formFolder As HierachyItems.Organization.FormFolder, ByVal columns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor), ByVal fieldNameType As Dictionary(Of String, BaseFieldType), ByVal dateFormat As String, ByVal timeFormat As String, ByVal explorerViewRowCount As Integer, ByVal localOffsetHoursSummer As Integer, ByVal localOffsetHoursWinter As Integer)
       If columns IsNot Nothing Then
         Dim valueDictionary As GartaNiaDictionary(Of Integer, String) = New GartaNiaDictionary(Of Integer, String)()
-        Dim filteredColumns As GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor) = New GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor)()
+        Dim filteredColumns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor) = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)()
         Dim fieldNameValueDictionary As Dictionary(Of String, String)
         Dim columnType As BaseFieldType
 
 
-        For Each column As Explorers.ExplorerColumnDescriptor In columns
+        For Each column As GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor In columns
           'There is always atleeast one field supported.
           fieldNameValueDictionary = New Dictionary(Of String, String)
           For Each fieldName As String In column.Fields
@@ -201,15 +201,15 @@ Namespace Model.Providers.Database
     ''' This is the same per-column logic as FillCustomColumnPropertiesForFormFolder, exposed as a
     ''' FillCustomColumnProperties overload.
     ''' </summary>
-    Private Overloads Sub FillCustomColumnProperties(formFolder As HierachyItems.Organization.FormFolder, columns As GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor), fieldNameType As Dictionary(Of String, BaseFieldType), dateFormat As String, timeFormat As String, explorerViewRowCount As Integer, localOffsetHoursSummer As Integer, localOffsetHoursWinter As Integer)
+    Private Overloads Sub FillCustomColumnProperties(formFolder As HierachyItems.Organization.FormFolder, columns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor), fieldNameType As Dictionary(Of String, BaseFieldType), dateFormat As String, timeFormat As String, explorerViewRowCount As Integer, localOffsetHoursSummer As Integer, localOffsetHoursWinter As Integer)
       If columns IsNot Nothing Then
         Dim valueDictionary As GartaNiaDictionary(Of Integer, String) = New GartaNiaDictionary(Of Integer, String)()
-        Dim filteredColumns As GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor) = New GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor)()
+        Dim filteredColumns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor) = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)()
         Dim fieldNameValueDictionary As Dictionary(Of String, String)
         Dim columnType As BaseFieldType
 
 
-        For Each column As Explorers.ExplorerColumnDescriptor In columns
+        For Each column As GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor In columns
           'There is always atleeast one field supported.
           fieldNameValueDictionary = New Dictionary(Of String, String)
           For Each fieldName As String In column.Fields
@@ -243,7 +243,7 @@ Namespace Model.Providers.Database
     ''' Returns Nothing when the agenda item query yields no row. Custom columns are filled only
     ''' when at least one column is given.
     ''' </summary>
-    Public Function LoadAgendaItemById(ByVal id As Integer, ByVal localOffsetHoursSummer As Integer, ByVal localOffsetHoursWinter As Integer, ByVal explorerViewId As Integer, ByVal dateFormat As String, ByVal timeFormat As String, ByVal cultureName As String, ByVal fieldExtractorCache As FieldExtractorCache, ByVal onlyBuiltInFieldsPresent As Boolean, fieldNameTypeDictionary As Dictionary(Of String, BaseFieldType), explorerColumns As GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor), explorerSortingColumns As GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor), explorerViewRowCount As Integer, metaFieldList As GartaNiaObjectList(Of MetaForms.Field), builtInFieldList As GartaNiaObjectList(Of Enums.Designer.BuiltInField)) As HierachyItems.Organization.OrganizationItem
+    Public Function LoadAgendaItemById(ByVal id As Integer, ByVal localOffsetHoursSummer As Integer, ByVal localOffsetHoursWinter As Integer, ByVal explorerViewId As Integer, ByVal dateFormat As String, ByVal timeFormat As String, ByVal cultureName As String, ByVal fieldExtractorCache As FieldExtractorCache, ByVal onlyBuiltInFieldsPresent As Boolean, fieldNameTypeDictionary As Dictionary(Of String, BaseFieldType), explorerColumns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor), explorerSortingColumns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor), explorerViewRowCount As Integer, metaFieldList As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field), builtInFieldList As GartaNiaObjectList(Of Enums.Designer.BuiltInField)) As HierachyItems.Organization.OrganizationItem
       Dim document As HierachyItems.Organization.Document = Nothing
       Dim OUDR As OrganizationHierachy_LoadAgendaItemById = Nothing
       Try
@@ -299,10 +299,10 @@ Namespace Model.Providers.Database
         .ParentType = OUDR.parenttype
         .ParentId = OUDR.parentid
         .Created = OUDR.Created
-        .CreatedBy_Name = Users.UserInformation.LoadById(Me.Provider, OUDR.CreatedBy, OUDR.CreatedBy_Name).DisplayName
+        .CreatedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, OUDR.CreatedBy, OUDR.CreatedBy_Name).DisplayName
         .CreatedBy_Id = OUDR.CreatedBy
         .LastEdited = OUDR.LastEdited
-        .LastEditedBy_Name = Users.UserInformation.LoadById(Me.Provider, OUDR.LastEditedBy, OUDR.LastEditedBy_Name).DisplayName
+        .LastEditedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, OUDR.LastEditedBy, OUDR.LastEditedBy_Name).DisplayName
         .LastEditedBy_Id = OUDR.LastEditedBy
         .PermissionRootRecordId = OUDR.PermissionRootRecordId
         .PermissionRootTableId = CType(OUDR.PermissionRootTableId, Enums.TableId)
@@ -316,7 +316,7 @@ Namespace Model.Providers.Database
     Private Overloads Sub FillProperties(ByVal item As HierachyItems.Organization.Document, ByVal OUDR As OrganizationHierachy_LoadById)
       With item
         .CheckedOutToId = OUDR.CheckOutTo
-        .CheckedOutTo = Users.UserInformation.LoadById(Me.Provider, OUDR.CheckOutTo)
+        .CheckedOutTo = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, OUDR.CheckOutTo)
 
         .FileId = OUDR.fileId
         .PathToPreview = OUDR.PathToPreview
@@ -358,7 +358,7 @@ Namespace Model.Providers.Database
         ' The publisher's name is looked up only for a positive id. Otherwise PublishedBy_Name is
         ' left unchanged.
         If OUDR.PublishedBy > 0 Then
-          .PublishedBy_Name = Users.UserInformation.LoadById(Me.Provider, OUDR.PublishedBy, OUDR.PublishedBy_Name).DisplayName
+          .PublishedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, OUDR.PublishedBy, OUDR.PublishedBy_Name).DisplayName
         End If
         .Description = OUDR.Description
         .CheckOutDate = OUDR.CheckOutDate

@@ -25,7 +25,7 @@ Namespace Model.Providers.Database
                                                       file As HierachyItems.Organization.File,
                                                       fileFolder As HierachyItems.Organization.FileFolder,
                                                       ouFolder As HierachyItems.Organization.OrganizationalUnitFolder,
-                                                      columns As GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor),
+                                                      columns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor),
                                                       fieldNameType As Dictionary(Of String, BaseFieldType),
                                                       onlyBuiltInFieldsPresent As Boolean,
                                                       dateFormat As String,
@@ -36,11 +36,11 @@ Namespace Model.Providers.Database
                                                       cultureName As String,
                                                       fieldExtractorCache As FieldExtractorCache,
                                                       databaseProvider As Provider,
-                                                      metaFieldsCache As GartaNiaObjectList(Of MetaForms.Field),
+                                                      metaFieldsCache As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field),
                                                       builtInFieldList As GartaNiaObjectList(Of BuiltInField),
                                                       Optional useExistingCustomData As Boolean = False)
 
-            Dim allCustomFields As GartaNiaObjectList(Of Explorers.ObjectCustomFieldValue)
+            Dim allCustomFields As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ObjectCustomFieldValue)
             ' When this admin setting is off, allCustomFields stays Nothing. Custom values then
             ' come only from the lazy extraction in the column loop.
             Dim loadCustomField As Boolean = DirectCast(Settings.AllSettings(SettingEnum.USE_EXTENDED_SEARCHABLE_CUSTOM_DATA).Value, BooleanValue)(TypeSetting.AdminSetting)
@@ -63,7 +63,7 @@ Namespace Model.Providers.Database
                 Dim isFieldFolder As Boolean = Not fileFolder Is Nothing
                 Dim isOUFolder As Boolean = Not ouFolder Is Nothing
 
-                Dim columnDesriptorList As GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor) = New GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor)
+                Dim columnDesriptorList As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor) = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
                 Dim columnsResponse As GartaNiaDictionary(Of Integer, String) = New GartaNiaDictionary(Of Integer, String)()
                 Dim applyCellFormattingRuleToColumnResponse As GartaNiaObjectList(Of Integer) = New GartaNiaObjectList(Of Integer)
                 Dim applyColumnRuleDescriptorToColumnCollection As GartaNiaDictionary(Of Integer, String) = New GartaNiaDictionary(Of Integer, String)
@@ -165,14 +165,14 @@ Namespace Model.Providers.Database
 
                         ' Document takes precedence over file when both are passed.
                         If Not document Is Nothing AndAlso currentDocumentRuleConditionEvaluator Is Nothing Then
-                            currentDocumentRuleConditionEvaluator = Explorers.ConditionEvaluator.Create(databaseProvider, doc,
+                            currentDocumentRuleConditionEvaluator = GartaNia.Fundamentals.Model.Explorers.ConditionEvaluator.Create(databaseProvider, doc,
                                                                                 localOffsetHoursSummer, localOffsetHoursWinter,
                                                                                 fieldExtractor, builtInFieldTypes, Explorers.ExplorerCellFormattingRule.GetAvailabelBaseFieldTypeList, customFieldsRawValueSummary)
                         ElseIf Not document Is Nothing AndAlso Not currentDocumentRuleConditionEvaluator Is Nothing Then
                             currentDocumentRuleConditionEvaluator.UpdateConditionEvaluatorObjectInfo(
                                 doc, localOffsetHoursSummer, localOffsetHoursWinter, fieldExtractor, customFieldsRawValueSummary)
                         ElseIf Not file Is Nothing AndAlso currentFileRuleConditionEvaluator Is Nothing Then
-                            currentFileRuleConditionEvaluator = Explorers.ConditionEvaluator.Create(databaseProvider, f,
+                            currentFileRuleConditionEvaluator = GartaNia.Fundamentals.Model.Explorers.ConditionEvaluator.Create(databaseProvider, f,
                                                                                 localOffsetHoursSummer, localOffsetHoursWinter,
                                                                                 fieldExtractor, builtInFieldTypes, Explorers.ExplorerCellFormattingRule.GetAvailabelBaseFieldTypeList, customFieldsRawValueSummary)
                         ElseIf Not file Is Nothing AndAlso Not currentFileRuleConditionEvaluator Is Nothing Then
@@ -187,7 +187,7 @@ Namespace Model.Providers.Database
                 ' Values and rule results are written to this clone, not to the descriptor held in
                 ' columns.
                 For Each columndescriptor In columns
-                    Dim newColumndescriptor As Explorers.ExplorerColumnDescriptor =
+                    Dim newColumndescriptor As GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor =
                         columndescriptor.Clone(copyChildren:=False)
                     Dim columnPartsResponse As Dictionary(Of String, String) = New Dictionary(Of String, String)
 
@@ -238,7 +238,7 @@ Namespace Model.Providers.Database
                                             ' The item's stored CustomData string is passed only
                                             ' when useExistingCustomData is True; otherwise
                                             ' String.Empty is passed.
-                                            Dim customFieldsFromData As GartaNiaObjectList(Of Explorers.ObjectCustomFieldValue) = Explorers.ObjectCustomFieldValue.ExtractByObjectId(databaseProvider, customFieldId, customFieldTableId, loadCustomField, If(useExistingCustomData = True, customDataString, String.Empty))
+                                            Dim customFieldsFromData As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ObjectCustomFieldValue) = Explorers.ObjectCustomFieldValue.ExtractByObjectId(databaseProvider, customFieldId, customFieldTableId, loadCustomField, If(useExistingCustomData = True, customDataString, String.Empty))
                                             dataReadFromCustomDataAlreadyExecuted = True
 
                                             If Not customFieldsFromData Is Nothing Then
@@ -389,7 +389,7 @@ Namespace Model.Providers.Database
         ''' field is a picker. Both outputs are reset on every call. Unknown field names are
         ''' ignored. With no known fields, onlyDateFieldsPresent stays True.
         ''' </summary>
-        Public Shared Sub CheckFieldTypes(columns As GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor),
+        Public Shared Sub CheckFieldTypes(columns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor),
                                           fieldNameType As Dictionary(Of String, BaseFieldType),
                                           ByRef onlyDateFieldsPresent As Boolean,
                                           ByRef pickersPresent As Boolean)
@@ -482,13 +482,13 @@ Namespace Model.Providers.Database
                 .ParentType = dr.NodeType
                 .DisplayName = dr.Title
                 .CheckedOutToId = dr.CheckOutTo
-                .CheckedOutTo = Users.UserInformation.LoadById(Me.Provider, dr.CheckOutTo)
+                .CheckedOutTo = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.CheckOutTo)
                 .Extension = dr.Extension
                 .Created = dr.Created
-                .CreatedBy_Name = Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+                .CreatedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
                 .CreatedBy_Id = dr.CreatedBy
                 .LastEdited = dr.LastEdited
-                .LastEditedBy_Name = Users.UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+                .LastEditedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
                 .LastEditedBy_Id = dr.LastEditedBy
                 .Type = NodeType.Document
                 ' Description takes precedence. Summary is used only when Description is null or
@@ -507,7 +507,7 @@ Namespace Model.Providers.Database
                 .Number = dr.Number
                 .Published = dr.Published
                 .PublishedBy = dr.PublishedBy
-                .PublishedBy_Name = Users.UserInformation.LoadById(Me.Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
+                .PublishedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
                 .ImageSize = dr.ImageSize
                 .ReadOnlyExtension = dr.ReadOnlyExtension
                 .TypeName = dr.TypeName

@@ -14,7 +14,7 @@ Namespace Model.Providers.Database
         ''' Loads the case files directly under a node, optionally filling custom column values, and
         ''' returns them sorted by the sorting column or by display name.
         ''' </summary>
-        Private Function LoadFilesByParent(parentId As Integer, parentType As NodeType, documentViewId As Integer, fileViewId As Integer, nextNodeId As Integer, nextNodeType As NodeType, isOffline As Boolean, columns As GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor), fieldNameTypes As Dictionary(Of String, BaseFieldType), onlyBuiltInFieldsPresent As Boolean, dateFormat As String, timeFormat As String, explorerViewRowCount As Integer, localOffsetHoursSummer As Integer, localOffsetHoursWinter As Integer, cultureName As String, sortingColumns As GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor), fillCustomColumns As Boolean, metaFieldList As GartaNiaObjectList(Of Field), builtInFieldList As GartaNiaObjectList(Of BuiltInField) _
+        Private Function LoadFilesByParent(parentId As Integer, parentType As NodeType, documentViewId As Integer, fileViewId As Integer, nextNodeId As Integer, nextNodeType As NodeType, isOffline As Boolean, columns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor), fieldNameTypes As Dictionary(Of String, BaseFieldType), onlyBuiltInFieldsPresent As Boolean, dateFormat As String, timeFormat As String, explorerViewRowCount As Integer, localOffsetHoursSummer As Integer, localOffsetHoursWinter As Integer, cultureName As String, sortingColumns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor), fillCustomColumns As Boolean, metaFieldList As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field), builtInFieldList As GartaNiaObjectList(Of BuiltInField) _
             ) As GartaNiaObjectList(Of HierarchyItem)
             Dim result As New GartaNiaObjectList(Of HierarchyItem)()
 
@@ -169,7 +169,7 @@ Namespace Model.Providers.Database
         ''' Loads files linked as shortcuts under a node, always filling custom columns, and sorts
         ''' them like LoadFilesByParent.
         ''' </summary>
-        Private Function LoadFileShortCutsByParent(parentId As Integer, parentType As NodeType, fileViewId As Integer, columns As GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor), fieldNameTypes As Dictionary(Of String, BaseFieldType), onlyBuiltInFieldsPresent As Boolean, dateFormat As String, timeFormat As String, explorerViewRowCount As Integer, localOffsetHoursSummer As Integer, localOffsetHoursWinter As Integer, cultureName As String, sortingColumns As GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor), metaFieldList As GartaNiaObjectList(Of Field), builtInFieldList As GartaNiaObjectList(Of BuiltInField) _
+        Private Function LoadFileShortCutsByParent(parentId As Integer, parentType As NodeType, fileViewId As Integer, columns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor), fieldNameTypes As Dictionary(Of String, BaseFieldType), onlyBuiltInFieldsPresent As Boolean, dateFormat As String, timeFormat As String, explorerViewRowCount As Integer, localOffsetHoursSummer As Integer, localOffsetHoursWinter As Integer, cultureName As String, sortingColumns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor), metaFieldList As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field), builtInFieldList As GartaNiaObjectList(Of BuiltInField) _
             ) As GartaNiaObjectList(Of HierarchyItem)
             Dim result As New GartaNiaObjectList(Of HierarchyItem)()
 
@@ -260,10 +260,10 @@ Namespace Model.Providers.Database
             Dim loadCorrespondentText = False
             Dim fieldNameTypes As New Dictionary(Of String, BaseFieldType)
 
-            Dim columns As New GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor)
-            Dim sortingColumns As New GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor)
+            Dim columns As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
+            Dim sortingColumns As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
 
-            Dim metaFieldList As New GartaNiaObjectList(Of Field)
+            Dim metaFieldList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field)
             Dim builtInFieldList As GartaNiaObjectList(Of BuiltInField) = Nothing
 
             Dim localOffsetHours As Integer = 0
@@ -310,7 +310,7 @@ Namespace Model.Providers.Database
         ''' Loads the documents under a node, optionally restricted to an email group or an agenda
         ''' item folder, and sorts them unless an email group is given.
         ''' </summary>
-        Private Overloads Function LoadDocumentsByParent(parentId As Integer, parentType As NodeType, documentViewId As Integer, fileViewId As Integer, nextNodeId As Integer, nextNodeType As NodeType, isOffline As Boolean, columns As GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor), fieldNameTypes As Dictionary(Of String, BaseFieldType), onlyBuiltInFieldsPresent As Boolean, dateFormat As String, timeFormat As String, explorerViewRowCount As Integer, localOffsetHoursSummer As Integer, localOffsetHoursWinter As Integer, cultureName As String, metaFieldList As GartaNiaObjectList(Of Field), builtInFieldList As GartaNiaObjectList(Of BuiltInField), Optional emailGroupName As String = "", Optional emailGroup As EmailGroupType = EmailGroupType.Undefined, Optional emailGroupVirtualId As Integer = 0, Optional parentEmailGroupExpanded As Boolean = False, Optional loadCustomData As Boolean = False, Optional loadItemsForEmailGroup As Boolean = False, Optional isPagingMode As Boolean = False, Optional sortingColumns As GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor) = Nothing, Optional folderType As Model.FileFolder.FolderTypes = Model.FileFolder.FolderTypes.Regular, Optional showAllDocumentsInCase As Boolean = False, Optional useExistingCustomData As Boolean = False _
+        Private Overloads Function LoadDocumentsByParent(parentId As Integer, parentType As NodeType, documentViewId As Integer, fileViewId As Integer, nextNodeId As Integer, nextNodeType As NodeType, isOffline As Boolean, columns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor), fieldNameTypes As Dictionary(Of String, BaseFieldType), onlyBuiltInFieldsPresent As Boolean, dateFormat As String, timeFormat As String, explorerViewRowCount As Integer, localOffsetHoursSummer As Integer, localOffsetHoursWinter As Integer, cultureName As String, metaFieldList As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field), builtInFieldList As GartaNiaObjectList(Of BuiltInField), Optional emailGroupName As String = "", Optional emailGroup As EmailGroupType = EmailGroupType.Undefined, Optional emailGroupVirtualId As Integer = 0, Optional parentEmailGroupExpanded As Boolean = False, Optional loadCustomData As Boolean = False, Optional loadItemsForEmailGroup As Boolean = False, Optional isPagingMode As Boolean = False, Optional sortingColumns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor) = Nothing, Optional folderType As Model.FileFolder.FolderTypes = Model.FileFolder.FolderTypes.Regular, Optional showAllDocumentsInCase As Boolean = False, Optional useExistingCustomData As Boolean = False _
             ) As GartaNiaObjectList(Of HierarchyItem)
             Dim result As New GartaNiaObjectList(Of HierarchyItem)()
 
@@ -422,7 +422,7 @@ Namespace Model.Providers.Database
             If emailGroup = EmailGroupType.Undefined Then
                 ' DirectCast throws InvalidCastException if the loaded setting is not a
                 ' DropDownValueNew.
-                Dim rikSortingType = DirectCast(Setting.Setting.LoadBySettingId(DatabaseProvider, SettingEnum.OrganizationHierachy_DocumentSortingLogic), Setting.DropDownValueNew)(TypeSetting.UserSetting)
+                Dim rikSortingType = DirectCast(GartaNia.Fundamentals.Model.Setting.Setting.LoadBySettingId(DatabaseProvider, SettingEnum.OrganizationHierachy_DocumentSortingLogic), Setting.DropDownValueNew)(TypeSetting.UserSetting)
 
                 Dim parentSortOrder = ListSortDirection.Ascending
                 If parentType = NodeType.File Then
@@ -443,7 +443,7 @@ Namespace Model.Providers.Database
                     If sortingColumn.ValuePattern = "[ExplorerView_Name]" Then
                         result.SortingType = rikSortingType
                     Else
-                        result.SortingType = Setting.SettingDropDownItemNew.OrganizationSortingLogic_Alphabetic
+                        result.SortingType = GartaNia.Fundamentals.Model.Setting.SettingDropDownItemNew.OrganizationSortingLogic_Alphabetic
                     End If
                     result.Sort("SortingHash", sortOrder)
                 Else
@@ -458,7 +458,7 @@ Namespace Model.Providers.Database
         ''' Loads agenda item documents under a node. Custom columns are always filled against an
         ''' empty part cache, and the result is always sorted by display name ascending.
         ''' </summary>
-        Private Function LoadAgendaItemsByParent(parentId As Integer, parentType As NodeType, documentViewId As Integer, fileViewId As Integer, nextNodeId As Integer, nextNodeType As NodeType, columns As GartaNiaObjectList(Of Explorers.ExplorerColumnDescriptor), fieldNameTypes As Dictionary(Of String, BaseFieldType), onlyBuiltInFieldsPresent As Boolean, dateFormat As String, timeFormat As String, explorerViewRowCount As Integer, localOffsetHoursSummer As Integer, localOffsetHoursWinter As Integer, cultureName As String, metaFieldList As GartaNiaObjectList(Of Field), builtInFieldList As GartaNiaObjectList(Of BuiltInField), Optional loadCustomData As Boolean = False) As GartaNiaObjectList(Of HierarchyItem)
+        Private Function LoadAgendaItemsByParent(parentId As Integer, parentType As NodeType, documentViewId As Integer, fileViewId As Integer, nextNodeId As Integer, nextNodeType As NodeType, columns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor), fieldNameTypes As Dictionary(Of String, BaseFieldType), onlyBuiltInFieldsPresent As Boolean, dateFormat As String, timeFormat As String, explorerViewRowCount As Integer, localOffsetHoursSummer As Integer, localOffsetHoursWinter As Integer, cultureName As String, metaFieldList As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field), builtInFieldList As GartaNiaObjectList(Of BuiltInField), Optional loadCustomData As Boolean = False) As GartaNiaObjectList(Of HierarchyItem)
             Dim result As New GartaNiaObjectList(Of HierarchyItem)()
 
             'Oszlophoz társított értékek beszerzése

@@ -5,7 +5,6 @@ Imports CommonEnums
 Imports Microsoft.Data.SqlClient
 Imports GartaNia.Fundamentals.Model.Interfaces.SigningEnums
 Imports ns = GartaNia.Fundamentals.Model.Interfaces
-Imports ms=GartaNia.Fundamentals.Model
 
 Namespace Model.Providers.Database
 Partial Public Class OrganizationHierachy

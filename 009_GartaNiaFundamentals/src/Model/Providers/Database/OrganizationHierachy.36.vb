@@ -32,47 +32,47 @@ Partial Public Class OrganizationHierachy
         ''' </summary>
         Public ReadOnly Property FileId() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_FileId)
+                Return GartaNiaDB.GetInteger(_FileId)
             End Get
         End Property
         Public ReadOnly Property Number() As String
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetString(_Number)
+                Return GartaNiaDB.GetString(_Number)
             End Get
         End Property
         Public ReadOnly Property MajorVersion() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_MajorVersion)
+                Return GartaNiaDB.GetInteger(_MajorVersion)
             End Get
         End Property
         Public ReadOnly Property MinorVersion() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_MinorVersion)
+                Return GartaNiaDB.GetInteger(_MinorVersion)
             End Get
         End Property
         Public ReadOnly Property Published() As Date
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetDateTime(_Published)
+                Return GartaNiaDB.GetDateTime(_Published)
             End Get
         End Property
         Public ReadOnly Property PublishedBy() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_PublishedBy)
+                Return GartaNiaDB.GetInteger(_PublishedBy)
             End Get
         End Property
         Public ReadOnly Property PublishedBy_Name() As String
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetString(_PublishedBy_Name)
+                Return GartaNiaDB.GetString(_PublishedBy_Name)
             End Get
         End Property
         Public ReadOnly Property PathToPreview() As String
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetString(_PathToPreview)
+                Return GartaNiaDB.GetString(_PathToPreview)
             End Get
         End Property
         Public ReadOnly Property PathToThumbnail() As String
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetString(_PathToThumbnail)
+                Return GartaNiaDB.GetString(_PathToThumbnail)
             End Get
         End Property
         ''' <summary>
@@ -80,107 +80,107 @@ Partial Public Class OrganizationHierachy
         ''' </summary>
         Public ReadOnly Property ImageSize() As String
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetString(_ImageSize)
+                Return GartaNiaDB.GetString(_ImageSize)
             End Get
         End Property
         Public ReadOnly Property Deleted() As Boolean
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetBoolean(_Deleted)
+                Return GartaNiaDB.GetBoolean(_Deleted)
             End Get
         End Property
         Public ReadOnly Property DeletedRefNodeId() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_DeletedRefNodeId)
+                Return GartaNiaDB.GetInteger(_DeletedRefNodeId)
             End Get
         End Property
         Public ReadOnly Property DeletedNodeType() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_DeletedNodeType)
+                Return GartaNiaDB.GetInteger(_DeletedNodeType)
             End Get
         End Property
         Public ReadOnly Property DeletedDate() As Date
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetDateTime(_DeletedDate)
+                Return GartaNiaDB.GetDateTime(_DeletedDate)
             End Get
         End Property
         Public ReadOnly Property DeletedBy() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_DeletedBy)
+                Return GartaNiaDB.GetInteger(_DeletedBy)
             End Get
         End Property
         Public ReadOnly Property ReadOnlyExtension() As Boolean
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetBoolean(_ReadOnlyExtension)
+                Return GartaNiaDB.GetBoolean(_ReadOnlyExtension)
             End Get
         End Property
         Public ReadOnly Property TypeName() As String
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetString(_TypeName)
+                Return GartaNiaDB.GetString(_TypeName)
             End Get
         End Property
         Public ReadOnly Property Link() As String
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetString(_Link)
+                Return GartaNiaDB.GetString(_Link)
             End Get
         End Property
         Public ReadOnly Property LinkType() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_LinkType)
+                Return GartaNiaDB.GetInteger(_LinkType)
             End Get
         End Property
         Public ReadOnly Property DocumentTypeId() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_DocumentTypeId)
+                Return GartaNiaDB.GetInteger(_DocumentTypeId)
             End Get
         End Property
         Public ReadOnly Property Description() As String
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetString(_Description)
+                Return GartaNiaDB.GetString(_Description)
             End Get
         End Property
         Public ReadOnly Property MailListId() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_MailListId)
+                Return GartaNiaDB.GetInteger(_MailListId)
             End Get
         End Property
         Public ReadOnly Property CheckOutDate() As Date
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetDateTime(_CheckOutDate)
+                Return GartaNiaDB.GetDateTime(_CheckOutDate)
             End Get
         End Property
         Public ReadOnly Property DefaultNameFormat() As String
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetString(_DefaultNameFormat)
+                Return GartaNiaDB.GetString(_DefaultNameFormat)
             End Get
         End Property
         Public ReadOnly Property CreationPath() As String
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetString(_CreationPath)
+                Return GartaNiaDB.GetString(_CreationPath)
             End Get
         End Property
         Public ReadOnly Property IsWriteProtected() As Boolean
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetBoolean(_IsWriteProtected)
+                Return GartaNiaDB.GetBoolean(_IsWriteProtected)
             End Get
         End Property
         Public ReadOnly Property SigningRoleTypeId() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_SigningRoleTypeId)
+                Return GartaNiaDB.GetInteger(_SigningRoleTypeId)
             End Get
         End Property
         Public ReadOnly Property SkipRequestSigningForm() As Boolean
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetBoolean(_SkipRequestSigningForm)
+                Return GartaNiaDB.GetBoolean(_SkipRequestSigningForm)
             End Get
         End Property
         Public ReadOnly Property SkipSigningMarkerEditor() As Boolean
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetBoolean(_SkipSigningMarkerEditor)
+                Return GartaNiaDB.GetBoolean(_SkipSigningMarkerEditor)
             End Get
         End Property
         Public ReadOnly Property AutomaticDiscardingCodeId() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_AutomaticDiscardingCodeId)
+                Return GartaNiaDB.GetInteger(_AutomaticDiscardingCodeId)
             End Get
         End Property
 
@@ -269,134 +269,134 @@ Partial Public Class OrganizationHierachy
         ''' here.
         ''' </summary>
         Protected Overrides Sub GetOrdinal()
-            _DocumentId = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("DocumentId")
-            _RefNodeId = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("RefNodeId")
-            _NodeType = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("NodeType")
-            _Title = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("Title")
-            _CheckOutTo = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("CheckOutTo")
-            _Extension = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("Extension")
-            _Created = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("Created")
-            _CreatedBy = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("CreatedBy")
-            _CreatedBy_Name = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("CreatedBy_Name")
-            _LastEdited = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("LastEdited")
-            _LastEditedBy = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("LastEditedBy")
-            _LastEditedBy_Name = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("LastEditedBy_Name")
-            _Summary = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("Summary")
-            _Attachments = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("Attachments")
-            _FileId = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("FileId")
-            _Number = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("Number")
-            _MajorVersion = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("MajorVersion")
-            _MinorVersion = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("MinorVersion")
-            _Published = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("Published")
-            _PublishedBy = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("PublishedBy")
-            _PublishedBy_Name = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("PublishedBy_Name")
-            _IsOffline = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("IsOffline")
-            _PathToPreview = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("PathToPreview")
-            _PathToThumbnail = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("PathToThumbnail")
-            _ImageSize = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("ImageSize")
-            _Deleted = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("Deleted")
-            _DeletedRefNodeId = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("DeletedRefNodeId")
-            _DeletedNodeType = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("DeletedNodeType")
-            _DeletedDate = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("DeletedDate")
-            _DeletedBy = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("DeletedBy")
-            _ReadOnlyExtension = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("ReadOnlyExtension")
-            _TypeName = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("TypeName")
-            _HasNotes = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("HasNotes")
-            _Link = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("Link")
-            _LinkType = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("LinkType")
-            _DocumentTypeId = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("DocumentTypeId")
+            _DocumentId = GartaNiaDB.SQLDataReader.GetOrdinal("DocumentId")
+            _RefNodeId = GartaNiaDB.SQLDataReader.GetOrdinal("RefNodeId")
+            _NodeType = GartaNiaDB.SQLDataReader.GetOrdinal("NodeType")
+            _Title = GartaNiaDB.SQLDataReader.GetOrdinal("Title")
+            _CheckOutTo = GartaNiaDB.SQLDataReader.GetOrdinal("CheckOutTo")
+            _Extension = GartaNiaDB.SQLDataReader.GetOrdinal("Extension")
+            _Created = GartaNiaDB.SQLDataReader.GetOrdinal("Created")
+            _CreatedBy = GartaNiaDB.SQLDataReader.GetOrdinal("CreatedBy")
+            _CreatedBy_Name = GartaNiaDB.SQLDataReader.GetOrdinal("CreatedBy_Name")
+            _LastEdited = GartaNiaDB.SQLDataReader.GetOrdinal("LastEdited")
+            _LastEditedBy = GartaNiaDB.SQLDataReader.GetOrdinal("LastEditedBy")
+            _LastEditedBy_Name = GartaNiaDB.SQLDataReader.GetOrdinal("LastEditedBy_Name")
+            _Summary = GartaNiaDB.SQLDataReader.GetOrdinal("Summary")
+            _Attachments = GartaNiaDB.SQLDataReader.GetOrdinal("Attachments")
+            _FileId = GartaNiaDB.SQLDataReader.GetOrdinal("FileId")
+            _Number = GartaNiaDB.SQLDataReader.GetOrdinal("Number")
+            _MajorVersion = GartaNiaDB.SQLDataReader.GetOrdinal("MajorVersion")
+            _MinorVersion = GartaNiaDB.SQLDataReader.GetOrdinal("MinorVersion")
+            _Published = GartaNiaDB.SQLDataReader.GetOrdinal("Published")
+            _PublishedBy = GartaNiaDB.SQLDataReader.GetOrdinal("PublishedBy")
+            _PublishedBy_Name = GartaNiaDB.SQLDataReader.GetOrdinal("PublishedBy_Name")
+            _IsOffline = GartaNiaDB.SQLDataReader.GetOrdinal("IsOffline")
+            _PathToPreview = GartaNiaDB.SQLDataReader.GetOrdinal("PathToPreview")
+            _PathToThumbnail = GartaNiaDB.SQLDataReader.GetOrdinal("PathToThumbnail")
+            _ImageSize = GartaNiaDB.SQLDataReader.GetOrdinal("ImageSize")
+            _Deleted = GartaNiaDB.SQLDataReader.GetOrdinal("Deleted")
+            _DeletedRefNodeId = GartaNiaDB.SQLDataReader.GetOrdinal("DeletedRefNodeId")
+            _DeletedNodeType = GartaNiaDB.SQLDataReader.GetOrdinal("DeletedNodeType")
+            _DeletedDate = GartaNiaDB.SQLDataReader.GetOrdinal("DeletedDate")
+            _DeletedBy = GartaNiaDB.SQLDataReader.GetOrdinal("DeletedBy")
+            _ReadOnlyExtension = GartaNiaDB.SQLDataReader.GetOrdinal("ReadOnlyExtension")
+            _TypeName = GartaNiaDB.SQLDataReader.GetOrdinal("TypeName")
+            _HasNotes = GartaNiaDB.SQLDataReader.GetOrdinal("HasNotes")
+            _Link = GartaNiaDB.SQLDataReader.GetOrdinal("Link")
+            _LinkType = GartaNiaDB.SQLDataReader.GetOrdinal("LinkType")
+            _DocumentTypeId = GartaNiaDB.SQLDataReader.GetOrdinal("DocumentTypeId")
             ' The spellings IsEncripted and EncriptContractName must stay as written, because they
             ' are matched against the column names the procedure returns.
-            _IsEncripted = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("IsEncripted")
-            _EncriptContractName = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("EncriptContractName")
-            _TasksCount = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("TasksCount")
-            _FullOffline = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("FullOffline")
-            _FileStatus = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("FileStatus")
-            _Description = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("Description")
-            _MailListId = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("MailListId")
-            _CheckOutDate = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("CheckOutDate")
+            _IsEncripted = GartaNiaDB.SQLDataReader.GetOrdinal("IsEncripted")
+            _EncriptContractName = GartaNiaDB.SQLDataReader.GetOrdinal("EncriptContractName")
+            _TasksCount = GartaNiaDB.SQLDataReader.GetOrdinal("TasksCount")
+            _FullOffline = GartaNiaDB.SQLDataReader.GetOrdinal("FullOffline")
+            _FileStatus = GartaNiaDB.SQLDataReader.GetOrdinal("FileStatus")
+            _Description = GartaNiaDB.SQLDataReader.GetOrdinal("Description")
+            _MailListId = GartaNiaDB.SQLDataReader.GetOrdinal("MailListId")
+            _CheckOutDate = GartaNiaDB.SQLDataReader.GetOrdinal("CheckOutDate")
             ' This position feeds the Long getter FileSize; the other numeric columns in this
             ' result use Integer.
-            _FileSize = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("FileSize")
-            _AmountOfNewItems = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("AmountOfNewItems")
-            _Status = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("Status")
-            _Type = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("Type")
-            _ShortCutAttachments = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("ShortCutAttachments")
-            _DocumentIsUsedAsLetterMergeSource = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("DocumentIsUsedAsLetterMergeSource")
-            _OutlookItemKind = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("OutlookItemKind")
-            _HasShortcut = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("HasShortcut")
-            _AgendaItemId = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("AgendaItemId")
-            _LatestActiveVersion_Approved = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("LatestActiveVersion_Approved")
-            _IsInProcessSigning = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("IsInProcessSigning")
-            _EnvelopesSubStatusesBitSum = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("EnvelopesSubStatusesBitSum")
-            _CertifiedBySigning = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("CertifiedBySigning")
-            _ParentFileIsLocked = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("ParentFileIsLocked")
+            _FileSize = GartaNiaDB.SQLDataReader.GetOrdinal("FileSize")
+            _AmountOfNewItems = GartaNiaDB.SQLDataReader.GetOrdinal("AmountOfNewItems")
+            _Status = GartaNiaDB.SQLDataReader.GetOrdinal("Status")
+            _Type = GartaNiaDB.SQLDataReader.GetOrdinal("Type")
+            _ShortCutAttachments = GartaNiaDB.SQLDataReader.GetOrdinal("ShortCutAttachments")
+            _DocumentIsUsedAsLetterMergeSource = GartaNiaDB.SQLDataReader.GetOrdinal("DocumentIsUsedAsLetterMergeSource")
+            _OutlookItemKind = GartaNiaDB.SQLDataReader.GetOrdinal("OutlookItemKind")
+            _HasShortcut = GartaNiaDB.SQLDataReader.GetOrdinal("HasShortcut")
+            _AgendaItemId = GartaNiaDB.SQLDataReader.GetOrdinal("AgendaItemId")
+            _LatestActiveVersion_Approved = GartaNiaDB.SQLDataReader.GetOrdinal("LatestActiveVersion_Approved")
+            _IsInProcessSigning = GartaNiaDB.SQLDataReader.GetOrdinal("IsInProcessSigning")
+            _EnvelopesSubStatusesBitSum = GartaNiaDB.SQLDataReader.GetOrdinal("EnvelopesSubStatusesBitSum")
+            _CertifiedBySigning = GartaNiaDB.SQLDataReader.GetOrdinal("CertifiedBySigning")
+            _ParentFileIsLocked = GartaNiaDB.SQLDataReader.GetOrdinal("ParentFileIsLocked")
         End Sub
 
 
         Public ReadOnly Property DocumentId() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_DocumentId)
+                Return GartaNiaDB.GetInteger(_DocumentId)
             End Get
         End Property
         Public ReadOnly Property RefNodeId() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_RefNodeId)
+                Return GartaNiaDB.GetInteger(_RefNodeId)
             End Get
         End Property
         Public ReadOnly Property NodeType() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_NodeType)
+                Return GartaNiaDB.GetInteger(_NodeType)
             End Get
         End Property
         Public ReadOnly Property Title() As String
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetString(_Title)
+                Return GartaNiaDB.GetString(_Title)
             End Get
         End Property
         Public ReadOnly Property CheckOutTo() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_CheckOutTo)
+                Return GartaNiaDB.GetInteger(_CheckOutTo)
             End Get
         End Property
         Public ReadOnly Property Extension() As String
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetString(_Extension)
+                Return GartaNiaDB.GetString(_Extension)
             End Get
         End Property
         Public ReadOnly Property Created() As Date
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetDateTime(_Created)
+                Return GartaNiaDB.GetDateTime(_Created)
             End Get
         End Property
         Public ReadOnly Property CreatedBy() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_CreatedBy)
+                Return GartaNiaDB.GetInteger(_CreatedBy)
             End Get
         End Property
         Public ReadOnly Property CreatedBy_Name() As String
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetString(_CreatedBy_Name)
+                Return GartaNiaDB.GetString(_CreatedBy_Name)
             End Get
         End Property
         Public ReadOnly Property LastEdited() As Date
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetDateTime(_LastEdited)
+                Return GartaNiaDB.GetDateTime(_LastEdited)
             End Get
         End Property
         Public ReadOnly Property LastEditedBy() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_LastEditedBy)
+                Return GartaNiaDB.GetInteger(_LastEditedBy)
             End Get
         End Property
         Public ReadOnly Property LastEditedBy_Name() As String
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetString(_LastEditedBy_Name)
+                Return GartaNiaDB.GetString(_LastEditedBy_Name)
             End Get
         End Property
         Public ReadOnly Property Summary() As String
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetString(_Summary)
+                Return GartaNiaDB.GetString(_Summary)
             End Get
         End Property
         ''' <summary>
@@ -405,42 +405,42 @@ Partial Public Class OrganizationHierachy
         ''' </summary>
         Public ReadOnly Property Attachments() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_Attachments)
+                Return GartaNiaDB.GetInteger(_Attachments)
             End Get
         End Property
         Public ReadOnly Property FileId() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_FileId)
+                Return GartaNiaDB.GetInteger(_FileId)
             End Get
         End Property
         Public ReadOnly Property Number() As String
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetString(_Number)
+                Return GartaNiaDB.GetString(_Number)
             End Get
         End Property
         Public ReadOnly Property MajorVersion() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_MajorVersion)
+                Return GartaNiaDB.GetInteger(_MajorVersion)
             End Get
         End Property
         Public ReadOnly Property MinorVersion() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_MinorVersion)
+                Return GartaNiaDB.GetInteger(_MinorVersion)
             End Get
         End Property
         Public ReadOnly Property Published() As Date
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetDateTime(_Published)
+                Return GartaNiaDB.GetDateTime(_Published)
             End Get
         End Property
         Public ReadOnly Property PublishedBy() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_PublishedBy)
+                Return GartaNiaDB.GetInteger(_PublishedBy)
             End Get
         End Property
         Public ReadOnly Property PublishedBy_Name() As String
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetString(_PublishedBy_Name)
+                Return GartaNiaDB.GetString(_PublishedBy_Name)
             End Get
         End Property
         ''' <summary>
@@ -450,77 +450,77 @@ Partial Public Class OrganizationHierachy
         ''' </summary>
         Public ReadOnly Property IsOffline() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_IsOffline)
+                Return GartaNiaDB.GetInteger(_IsOffline)
             End Get
         End Property
         Public ReadOnly Property PathToPreview() As String
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetString(_PathToPreview)
+                Return GartaNiaDB.GetString(_PathToPreview)
             End Get
         End Property
         Public ReadOnly Property PathToThumbnail() As String
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetString(_PathToThumbnail)
+                Return GartaNiaDB.GetString(_PathToThumbnail)
             End Get
         End Property
         Public ReadOnly Property ImageSize() As String
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetString(_ImageSize)
+                Return GartaNiaDB.GetString(_ImageSize)
             End Get
         End Property
         Public ReadOnly Property Deleted() As Boolean
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetBoolean(_Deleted)
+                Return GartaNiaDB.GetBoolean(_Deleted)
             End Get
         End Property
         Public ReadOnly Property DeletedRefNodeId() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_DeletedRefNodeId)
+                Return GartaNiaDB.GetInteger(_DeletedRefNodeId)
             End Get
         End Property
         Public ReadOnly Property DeletedNodeType() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_DeletedNodeType)
+                Return GartaNiaDB.GetInteger(_DeletedNodeType)
             End Get
         End Property
         Public ReadOnly Property DeletedDate() As Date
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetDateTime(_DeletedDate)
+                Return GartaNiaDB.GetDateTime(_DeletedDate)
             End Get
         End Property
         Public ReadOnly Property DeletedBy() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_DeletedBy)
+                Return GartaNiaDB.GetInteger(_DeletedBy)
             End Get
         End Property
         Public ReadOnly Property ReadOnlyExtension() As Boolean
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetBoolean(_ReadOnlyExtension)
+                Return GartaNiaDB.GetBoolean(_ReadOnlyExtension)
             End Get
         End Property
         Public ReadOnly Property TypeName() As String
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetString(_TypeName)
+                Return GartaNiaDB.GetString(_TypeName)
             End Get
         End Property
         Public ReadOnly Property HasNotes() As Boolean
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetBoolean(_HasNotes)
+                Return GartaNiaDB.GetBoolean(_HasNotes)
             End Get
         End Property
         Public ReadOnly Property Link() As String
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetString(_Link)
+                Return GartaNiaDB.GetString(_Link)
             End Get
         End Property
         Public ReadOnly Property LinkType() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_LinkType)
+                Return GartaNiaDB.GetInteger(_LinkType)
             End Get
         End Property
         Public ReadOnly Property DocumentTypeId() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_DocumentTypeId)
+                Return GartaNiaDB.GetInteger(_DocumentTypeId)
             End Get
         End Property
         ''' <summary>
@@ -529,42 +529,42 @@ Partial Public Class OrganizationHierachy
         ''' </summary>
         Public ReadOnly Property IsEncripted() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_IsEncripted)
+                Return GartaNiaDB.GetInteger(_IsEncripted)
             End Get
         End Property
         Public ReadOnly Property EncriptContractName() As String
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetString(_EncriptContractName)
+                Return GartaNiaDB.GetString(_EncriptContractName)
             End Get
         End Property
         Public ReadOnly Property TasksCount() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_TasksCount)
+                Return GartaNiaDB.GetInteger(_TasksCount)
             End Get
         End Property
         Public ReadOnly Property FullOffline() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_FullOffline)
+                Return GartaNiaDB.GetInteger(_FullOffline)
             End Get
         End Property
         Public ReadOnly Property FileStatus() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_FileStatus)
+                Return GartaNiaDB.GetInteger(_FileStatus)
             End Get
         End Property
         Public ReadOnly Property Description() As String
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetString(_Description)
+                Return GartaNiaDB.GetString(_Description)
             End Get
         End Property
         Public ReadOnly Property MailListId() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_MailListId)
+                Return GartaNiaDB.GetInteger(_MailListId)
             End Get
         End Property
         Public ReadOnly Property CheckOutDate() As Date
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetDateTime(_CheckOutDate)
+                Return GartaNiaDB.GetDateTime(_CheckOutDate)
             End Get
         End Property
         ''' <summary>
@@ -573,27 +573,27 @@ Partial Public Class OrganizationHierachy
         ''' </summary>
         Public ReadOnly Property FileSize() As Long
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetLong(_FileSize)
+                Return GartaNiaDB.GetLong(_FileSize)
             End Get
         End Property
         Public ReadOnly Property AmountOfNewItems() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_AmountOfNewItems)
+                Return GartaNiaDB.GetInteger(_AmountOfNewItems)
             End Get
         End Property
         Public ReadOnly Property Status() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_Status)
+                Return GartaNiaDB.GetInteger(_Status)
             End Get
         End Property
         Public ReadOnly Property Type() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_Type)
+                Return GartaNiaDB.GetInteger(_Type)
             End Get
         End Property
         Public ReadOnly Property ShortCutAttachments() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_ShortCutAttachments)
+                Return GartaNiaDB.GetInteger(_ShortCutAttachments)
             End Get
         End Property
         ''' <summary>
@@ -602,12 +602,12 @@ Partial Public Class OrganizationHierachy
         ''' </summary>
         Public ReadOnly Property DocumentIsUsedAsLetterMergeSource() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_DocumentIsUsedAsLetterMergeSource)
+                Return GartaNiaDB.GetInteger(_DocumentIsUsedAsLetterMergeSource)
             End Get
         End Property
         Public ReadOnly Property OutlookItemKind() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_OutlookItemKind)
+                Return GartaNiaDB.GetInteger(_OutlookItemKind)
             End Get
         End Property
         ''' <summary>
@@ -616,12 +616,12 @@ Partial Public Class OrganizationHierachy
         ''' </summary>
         Public ReadOnly Property HasShortcut() As Boolean
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetBoolean(_HasShortcut)
+                Return GartaNiaDB.GetBoolean(_HasShortcut)
             End Get
         End Property
         Public ReadOnly Property AgendaItemId() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_AgendaItemId)
+                Return GartaNiaDB.GetInteger(_AgendaItemId)
             End Get
         End Property
         Public ReadOnly Property LatestActiveVersion_Approved As Boolean
@@ -631,7 +631,7 @@ Partial Public Class OrganizationHierachy
         End Property
         Public ReadOnly Property IsInProcessSigning() As Boolean
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetBoolean(_IsInProcessSigning)
+                Return GartaNiaDB.GetBoolean(_IsInProcessSigning)
             End Get
         End Property
         ''' <summary>
@@ -639,7 +639,7 @@ Partial Public Class OrganizationHierachy
         ''' </summary>
         Public ReadOnly Property EnvelopesSubStatusesBitSum() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_EnvelopesSubStatusesBitSum)
+                Return GartaNiaDB.GetInteger(_EnvelopesSubStatusesBitSum)
             End Get
         End Property
         ''' <summary>
@@ -654,7 +654,7 @@ Partial Public Class OrganizationHierachy
         End Property
         Public ReadOnly Property ParentFileIsLocked() As Boolean
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetBoolean(_ParentFileIsLocked)
+                Return GartaNiaDB.GetBoolean(_ParentFileIsLocked)
             End Get
         End Property
 
@@ -707,31 +707,31 @@ Partial Public Class OrganizationHierachy
         Protected Overrides Sub GetOrdinal()
             ' The column is named "FileID" in this result and "FileId" in the document results.
             ' Keep each string as the procedure spells it.
-            _FileID = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("FileID")
-            _RefNodeId = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("RefNodeId")
-            _NodeType = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("NodeType")
-            _Title = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("Title")
-            _Created = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("Created")
-            _CreatedBy = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("CreatedBy")
-            _CreatedBy_Name = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("CreatedBy_Name")
-            _LastEdited = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("LastEdited")
-            _LastEditedBy = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("LastEditedBy")
-            _LastEditedBy_Name = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("LastEditedBy_Name")
-            _Summary = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("Summary")
-            _IsOffline = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("IsOffline")
-            _TypeName = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("TypeName")
-            _HasNotes = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("HasNotes")
-            _Number = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("Number")
-            _FileTypeId = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("FileTypeId")
-            _DisplayNamePattern = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("DisplayNamePattern")
-            _IsEncripted = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("IsEncripted")
-            _EncriptContractName = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("EncriptContractName")
-            _TasksCount = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("TasksCount")
-            _FullOffline = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("FullOffline")
-            _Status = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("Status")
-            _SynchronizeSource = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("SynchronizeSource")
-            _AmountOfNewItems = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("AmountOfNewItems")
-            _HasWebPage = GartaNia.Fundamentals.GartaNiaDB.SQLDataReader.GetOrdinal("HasWebPage")
+            _FileID = GartaNiaDB.SQLDataReader.GetOrdinal("FileID")
+            _RefNodeId = GartaNiaDB.SQLDataReader.GetOrdinal("RefNodeId")
+            _NodeType = GartaNiaDB.SQLDataReader.GetOrdinal("NodeType")
+            _Title = GartaNiaDB.SQLDataReader.GetOrdinal("Title")
+            _Created = GartaNiaDB.SQLDataReader.GetOrdinal("Created")
+            _CreatedBy = GartaNiaDB.SQLDataReader.GetOrdinal("CreatedBy")
+            _CreatedBy_Name = GartaNiaDB.SQLDataReader.GetOrdinal("CreatedBy_Name")
+            _LastEdited = GartaNiaDB.SQLDataReader.GetOrdinal("LastEdited")
+            _LastEditedBy = GartaNiaDB.SQLDataReader.GetOrdinal("LastEditedBy")
+            _LastEditedBy_Name = GartaNiaDB.SQLDataReader.GetOrdinal("LastEditedBy_Name")
+            _Summary = GartaNiaDB.SQLDataReader.GetOrdinal("Summary")
+            _IsOffline = GartaNiaDB.SQLDataReader.GetOrdinal("IsOffline")
+            _TypeName = GartaNiaDB.SQLDataReader.GetOrdinal("TypeName")
+            _HasNotes = GartaNiaDB.SQLDataReader.GetOrdinal("HasNotes")
+            _Number = GartaNiaDB.SQLDataReader.GetOrdinal("Number")
+            _FileTypeId = GartaNiaDB.SQLDataReader.GetOrdinal("FileTypeId")
+            _DisplayNamePattern = GartaNiaDB.SQLDataReader.GetOrdinal("DisplayNamePattern")
+            _IsEncripted = GartaNiaDB.SQLDataReader.GetOrdinal("IsEncripted")
+            _EncriptContractName = GartaNiaDB.SQLDataReader.GetOrdinal("EncriptContractName")
+            _TasksCount = GartaNiaDB.SQLDataReader.GetOrdinal("TasksCount")
+            _FullOffline = GartaNiaDB.SQLDataReader.GetOrdinal("FullOffline")
+            _Status = GartaNiaDB.SQLDataReader.GetOrdinal("Status")
+            _SynchronizeSource = GartaNiaDB.SQLDataReader.GetOrdinal("SynchronizeSource")
+            _AmountOfNewItems = GartaNiaDB.SQLDataReader.GetOrdinal("AmountOfNewItems")
+            _HasWebPage = GartaNiaDB.SQLDataReader.GetOrdinal("HasWebPage")
 
         End Sub
 
@@ -741,57 +741,57 @@ Partial Public Class OrganizationHierachy
         ''' </summary>
         Public ReadOnly Property FileID() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_FileID)
+                Return GartaNiaDB.GetInteger(_FileID)
             End Get
         End Property
         Public ReadOnly Property RefNodeId() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_RefNodeId)
+                Return GartaNiaDB.GetInteger(_RefNodeId)
             End Get
         End Property
         Public ReadOnly Property NodeType() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_NodeType)
+                Return GartaNiaDB.GetInteger(_NodeType)
             End Get
         End Property
         Public ReadOnly Property Title() As String
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetString(_Title)
+                Return GartaNiaDB.GetString(_Title)
             End Get
         End Property
         Public ReadOnly Property Created() As Date
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetDateTime(_Created)
+                Return GartaNiaDB.GetDateTime(_Created)
             End Get
         End Property
         Public ReadOnly Property CreatedBy() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_CreatedBy)
+                Return GartaNiaDB.GetInteger(_CreatedBy)
             End Get
         End Property
         Public ReadOnly Property CreatedBy_Name() As String
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetString(_CreatedBy_Name)
+                Return GartaNiaDB.GetString(_CreatedBy_Name)
             End Get
         End Property
         Public ReadOnly Property LastEdited() As Date
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetDateTime(_LastEdited)
+                Return GartaNiaDB.GetDateTime(_LastEdited)
             End Get
         End Property
         Public ReadOnly Property LastEditedBy() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_LastEditedBy)
+                Return GartaNiaDB.GetInteger(_LastEditedBy)
             End Get
         End Property
         Public ReadOnly Property LastEditedBy_Name() As String
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetString(_LastEditedBy_Name)
+                Return GartaNiaDB.GetString(_LastEditedBy_Name)
             End Get
         End Property
         Public ReadOnly Property Summary() As String
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetString(_Summary)
+                Return GartaNiaDB.GetString(_Summary)
             End Get
         End Property
         ''' <summary>
@@ -800,32 +800,32 @@ Partial Public Class OrganizationHierachy
         ''' </summary>
         Public ReadOnly Property IsOffline() As Boolean
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetBoolean(_IsOffline)
+                Return GartaNiaDB.GetBoolean(_IsOffline)
             End Get
         End Property
         Public ReadOnly Property TypeName() As String
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetString(_TypeName)
+                Return GartaNiaDB.GetString(_TypeName)
             End Get
         End Property
         Public ReadOnly Property HasNotes() As Boolean
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetBoolean(_HasNotes)
+                Return GartaNiaDB.GetBoolean(_HasNotes)
             End Get
         End Property
         Public ReadOnly Property Number() As String
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetString(_Number)
+                Return GartaNiaDB.GetString(_Number)
             End Get
         End Property
         Public ReadOnly Property FileTypeId() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_FileTypeId)
+                Return GartaNiaDB.GetInteger(_FileTypeId)
             End Get
         End Property
         Public ReadOnly Property DisplayNamePattern() As String
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetString(_DisplayNamePattern)
+                Return GartaNiaDB.GetString(_DisplayNamePattern)
             End Get
         End Property
         ''' <summary>
@@ -834,39 +834,39 @@ Partial Public Class OrganizationHierachy
         ''' </summary>
         Public ReadOnly Property IsEncripted() As Boolean
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetBoolean(_IsEncripted)
+                Return GartaNiaDB.GetBoolean(_IsEncripted)
             End Get
         End Property
         Public ReadOnly Property EncriptContractName() As String
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetString(_EncriptContractName)
+                Return GartaNiaDB.GetString(_EncriptContractName)
             End Get
         End Property
         Public ReadOnly Property TasksCount() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_TasksCount)
+                Return GartaNiaDB.GetInteger(_TasksCount)
             End Get
         End Property
         Public ReadOnly Property FullOffline() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_FullOffline)
+                Return GartaNiaDB.GetInteger(_FullOffline)
             End Get
         End Property
 
         Public ReadOnly Property Status() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_Status)
+                Return GartaNiaDB.GetInteger(_Status)
             End Get
         End Property
         Public ReadOnly Property SynchronizeSource() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_SynchronizeSource)
+                Return GartaNiaDB.GetInteger(_SynchronizeSource)
             End Get
         End Property
 
         Public ReadOnly Property AmountOfNewItems() As Integer
             Get
-                Return GartaNia.Fundamentals.GartaNiaDB.GetInteger(_AmountOfNewItems)
+                Return GartaNiaDB.GetInteger(_AmountOfNewItems)
             End Get
         End Property
         Public ReadOnly Property HasWebPage As Boolean

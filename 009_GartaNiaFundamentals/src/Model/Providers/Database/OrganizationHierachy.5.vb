@@ -35,7 +35,7 @@ Namespace Model.Providers.Database
         ''' With it True it returns the contents of the single group named by emailGroupName.
         ''' </summary>
         Private Sub LoadEmailFolderItemsByParent(ByRef oUItemList As GartaNiaObjectList(Of HierarchyItem),
-                                                 columns As GartaNiaObjectList(Of ExplorerColumnDescriptor),
+                                                 columns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor),
                                                  explorerViewRowCount As Integer,
                                                  fieldNameTypeDictionary As Dictionary(Of String, BaseFieldType),
                                                  onlyBuiltInFieldsPresent As Boolean,
@@ -68,7 +68,7 @@ Namespace Model.Providers.Database
                                                  expandEmailConversation As Boolean,
                                                  emailConversationToExpand As String,
                                                  isPagingMode As Boolean,
-                                                 sortingColumns As GartaNiaObjectList(Of ExplorerColumnDescriptor),
+                                                 sortingColumns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor),
                                                  metaFieldList As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field),
                                                  builtInFieldList As GartaNiaObjectList(Of BuiltInField))
 

@@ -7,7 +7,7 @@ Namespace Model.Providers.Database
 		Inherits GartaNia.Fundamentals.Model.Providers.OrganizationHierachy
 
 
-		Private Sub SortEmailList(ByRef itemsList As GartaNiaObjectList(Of HierachyItems.HierarchyItem), explorerViewId As Integer, cultureName As String, sortingColumns As GartaNiaObjectList(Of ExplorerColumnDescriptor))
+		Private Sub SortEmailList(ByRef itemsList As GartaNiaObjectList(Of HierachyItems.HierarchyItem), explorerViewId As Integer, cultureName As String, sortingColumns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor))
 			Dim sortColumn = GetSortingColumn(sortingColumns)
 			Dim sortDirection = System.ComponentModel.ListSortDirection.Ascending
 			If sortColumn IsNot Nothing Then
@@ -21,7 +21,7 @@ Namespace Model.Providers.Database
 				If sortColumn.ValuePattern = "[ExplorerView_Name]" Then
 					itemsList.SortingType = SortingType
 				Else
-					itemsList.SortingType = Setting.SettingDropDownItemNew.OrganizationSortingLogic_Alphabetic
+					itemsList.SortingType = GartaNia.Fundamentals.Model.Setting.SettingDropDownItemNew.OrganizationSortingLogic_Alphabetic
 				End If
 				itemsList.Sort("SortingHash", direction)
 			Else
@@ -48,8 +48,8 @@ Namespace Model.Providers.Database
 			End If
 		End Sub
 
-		Public Shared Sub GetExplorerViewInformation(provider As Provider, explorerViewId As Integer, ByRef columns As GartaNiaObjectList(Of ExplorerColumnDescriptor), ByRef sortingColumns As GartaNiaObjectList(Of ExplorerColumnDescriptor), ByRef fieldNameTypeDictionary As Dictionary(Of String, Enums.Designer.BaseFieldType), ByRef onlyBuiltInFieldsPresent As Boolean, ByRef rowCount As Integer, ByRef metaFieldsList As GartaNiaObjectList(Of MetaForms.Field), ByRef builtInFieldList As GartaNiaObjectList(Of Enums.Designer.BuiltInField), Optional skipSortingByNodeType As Boolean = False)
-			sortingColumns = New GartaNiaObjectList(Of ExplorerColumnDescriptor)
+		Public Shared Sub GetExplorerViewInformation(provider As Provider, explorerViewId As Integer, ByRef columns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor), ByRef sortingColumns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor), ByRef fieldNameTypeDictionary As Dictionary(Of String, Enums.Designer.BaseFieldType), ByRef onlyBuiltInFieldsPresent As Boolean, ByRef rowCount As Integer, ByRef metaFieldsList As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field), ByRef builtInFieldList As GartaNiaObjectList(Of Enums.Designer.BuiltInField), Optional skipSortingByNodeType As Boolean = False)
+			sortingColumns = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
 			Dim loadedView As ExplorerView
 			Dim fieldNameList As List(Of String)
 
@@ -128,7 +128,7 @@ Namespace Model.Providers.Database
 					' Once columns exist, callers get empty lists rather than Nothing; with no
 					' view or no columns, these ByRef values stay as passed in.
 					If metaFieldsList Is Nothing Then
-						metaFieldsList = New GartaNiaObjectList(Of MetaForms.Field)
+						metaFieldsList = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field)
 					End If
 					If builtInFieldList Is Nothing Then
 						builtInFieldList = New GartaNiaObjectList(Of Enums.Designer.BuiltInField)

@@ -53,10 +53,10 @@ Namespace Model.Providers.Database
                 Dim canViewAllBuyLink As Boolean = False
 
                 Dim explorerViewFields As New Dictionary(Of String, BaseFieldType)
-                Dim explorerViewColumns As New GartaNiaObjectList(Of ExplorerColumnDescriptor)
-                Dim explorerViewTabs As New GartaNiaObjectList(Of ExplorerColumnDescriptor)
+                Dim explorerViewColumns As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
+                Dim explorerViewTabs As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
                 Dim personalizedDateColumnsCount As Integer = 0
-                Dim selectFileFields As New GartaNiaObjectList(Of MetaForms.Field)
+                Dim selectFileFields As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field)
 
                 Dim enabledBuiltInFields As GartaNiaObjectList(Of BuiltInField)
                 ' Only types with a column view fill the view data. For other types the column,
@@ -296,7 +296,7 @@ Namespace Model.Providers.Database
             ' for a duplicate.
             Dim output = delimiter
 
-            Dim doc As Document
+            Dim doc As GartaNia.Fundamentals.Model.Document
 
             ' the criteria is set to cut off the email adress with the variance's in display name
             Dim onlyNameAndNoMailFilterCriteria = "\(.*\)"

@@ -79,8 +79,8 @@ Namespace Model.Providers.Database
       Dim result As GartaNiaObjectList(Of HierarchyItem) = New GartaNiaObjectList(Of HierarchyItem)
       Dim userReadableFieldIndex As Boolean
       Dim controlTypeById As Dictionary(Of String, Enums.Designer.BaseFieldType)
-      Dim Columns As GartaNiaObjectList(Of ExplorerColumnDescriptor)
-      Dim SortColumns As GartaNiaObjectList(Of ExplorerColumnDescriptor)
+      Dim Columns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
+      Dim SortColumns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
       Dim MetaFormId As Integer
       Dim metafieldList As GartaNiaObjectList(Of Fundamentals.Model.MetaForms.Field)
       Dim builtInFields As GartaNiaObjectList(Of GartaNia.Fundamentals.Enums.Designer.BuiltInField)
@@ -90,8 +90,8 @@ Namespace Model.Providers.Database
 
         userReadableFieldIndex = False
         controlTypeById = New Dictionary(Of String, Enums.Designer.BaseFieldType)
-        Columns = New GartaNiaObjectList(Of ExplorerColumnDescriptor)
-        SortColumns = New GartaNiaObjectList(Of ExplorerColumnDescriptor)
+        Columns = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
+        SortColumns = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
         MetaFormId = 0
         metafieldList = New GartaNiaObjectList(Of Fundamentals.Model.MetaForms.Field)
 

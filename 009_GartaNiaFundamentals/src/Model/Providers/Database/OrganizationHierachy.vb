@@ -46,7 +46,7 @@ Namespace Model.Providers.Database
             Get
                 ' The setting is loaded on every access and is not cached. The user setting value
                 ' is returned.
-                Return DirectCast(Setting.Setting.LoadBySettingId(Me.DatabaseProvider, SettingEnum.SortingType), DropDownValueNew)(TypeSetting.UserSetting)
+                Return DirectCast(GartaNia.Fundamentals.Model.Setting.Setting.LoadBySettingId(Me.DatabaseProvider, SettingEnum.SortingType), DropDownValueNew)(TypeSetting.UserSetting)
             End Get
         End Property
 
@@ -137,7 +137,7 @@ Namespace Model.Providers.Database
             ' False or Undefined, and the folder type Regular.
             Return LoadDocumentsByParent(parentId, parentType,
                                          0, 0, 0, NodeType.Undefined, False, Nothing, Nothing, False, "", "", 0, 0, 0, "", Nothing, Nothing, "",
-                                         EmailGroupType.Undefined, 0, False, False, False, False, Nothing, FileFolder.FolderTypes.Regular, False, False)
+                                         EmailGroupType.Undefined, 0, False, False, False, False, Nothing, GartaNia.Fundamentals.Model.FileFolder.FolderTypes.Regular, False, False)
         End Function
 
         Public Overrides Function LoadDailyMailAttachmentsByParent(ByVal parentId As Integer, ByVal parentType As NodeType, ByVal isParentJournalized As Boolean) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.HierachyItems.HierarchyItem)
@@ -190,10 +190,10 @@ Namespace Model.Providers.Database
                 .CheckedOutTo = UserInformation.LoadById(Me.Provider, dr.CheckOutTo)
                 .Extension = dr.Extension
                 .Created = dr.Created
-                .CreatedBy_Name = UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+                .CreatedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
                 .CreatedBy_Id = dr.CreatedBy
                 .LastEdited = dr.LastEdited
-                .LastEditedBy_Name = UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+                .LastEditedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
                 .LastEditedBy_Id = dr.LastEditedBy
                 .Type = NodeType.Document
                 ' A non-empty Description wins. Nothing or an empty string falls back to Summary.
@@ -253,7 +253,7 @@ Namespace Model.Providers.Database
                 ' This uses the ParentType taken from the row. In the daily mail path the caller
                 ' replaces ParentType only after this check, so the requested parent never decides
                 ' MergeSourceTemplate.
-                If dr.Type = DocumentType.Template AndAlso .ParentType = NodeType.Document Then
+                If dr.Type = Enums.DocumentType.Template AndAlso .ParentType = NodeType.Document Then
                     .DocumentUsageType = HierachyItems.Organization.Document.DocumentUsageTypes.MergeSourceTemplate
                 End If
                 .StatusId = dr.Status
@@ -268,9 +268,9 @@ Namespace Model.Providers.Database
 
                 .DailyMailUsersString = String.Empty
                 .DailyMailGroupsString = String.Empty
-                Dim dailyMailLists As Fundamentals.Model.GartaNiaObjectList(Of MailList.DocumentMailListPart) = MailList.DocumentMailListPart.LoadDailyMailByDocumentId(Me.DatabaseProvider, .Id)
+                Dim dailyMailLists As Fundamentals.Model.GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MailList.DocumentMailListPart) = MailList.DocumentMailListPart.LoadDailyMailByDocumentId(Me.DatabaseProvider, .Id)
                 If dailyMailLists IsNot Nothing AndAlso dailyMailLists.Count > 0 Then
-                    Dim userDailyMailLists As Fundamentals.Model.GartaNiaObjectList(Of MailList.DocumentMailListPart) = MailList.DocumentMailListPart.GetAssignedUsersParts(dailyMailLists)
+                    Dim userDailyMailLists As Fundamentals.Model.GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MailList.DocumentMailListPart) = MailList.DocumentMailListPart.GetAssignedUsersParts(dailyMailLists)
                     If userDailyMailLists IsNot Nothing AndAlso userDailyMailLists.Count > 0 Then
                         ' Each user name gets "; " appended and the final two characters are cut
                         ' afterwards. Example: "A; B; " becomes "A; B". With no assigned users the
@@ -479,15 +479,15 @@ Namespace Model.Providers.Database
                 .Extension = dr.Extension
 
                 .Created = dr.Created
-                .CreatedBy_Name = UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+                .CreatedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
                 .CreatedBy_Id = dr.CreatedBy
                 .LastEdited = dr.LastEdited
-                .LastEditedBy_Name = UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+                .LastEditedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
                 .LastEditedBy_Id = dr.LastEditedBy
                 .FileSize = dr.FileSize
                 ' An empty name is passed, unlike the creator and editor lookups, which pass the
                 ' row's names.
-                .CheckedOutTo = UserInformation.LoadById(Me.DatabaseProvider, dr.CheckOutTo, "")
+                .CheckedOutTo = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.DatabaseProvider, dr.CheckOutTo, "")
                 ' Journal documents are typed SubFile, not Document. FixOuItemType maps this back
                 ' to Document when such an item is renamed.
                 .Type = NodeType.SubFile
@@ -540,10 +540,10 @@ Namespace Model.Providers.Database
                 ' number and display pattern.
                 .DisplayName = HierachyItems.Organization.OUItemNameFormatter.GetFileName(.Title, dr.Number, dr.DisplayNamePattern)
                 .Created = dr.Created
-                .CreatedBy_Name = UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+                .CreatedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
                 .CreatedBy_Id = dr.CreatedBy
                 .LastEdited = dr.LastEdited
-                .LastEditedBy_Name = UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+                .LastEditedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
                 .LastEditedBy_Id = dr.LastEditedBy
                 .Type = NodeType.File
                 .Summary = dr.Description

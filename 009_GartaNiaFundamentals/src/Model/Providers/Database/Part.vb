@@ -131,7 +131,7 @@ Namespace Model.Providers.Database
                         dl = New CompanyPart(Provider)
                         CType(dl, CompanyPart).Disabled = CBool(dr.Disabled)
                         CType(dl, CompanyPart).SynchronizeSource = dr.SynchronizeSource
-                        c = AddressBook.Company.Create(Provider)
+                        c = GartaNia.Fundamentals.Model.AddressBook.Company.Create(Provider)
                         c.Disabled = CBool(dr.Disabled)
                         c.DisplayName = dr.DisplayName
                         c.ContactId = dr.PartRecordId
@@ -186,11 +186,11 @@ Namespace Model.Providers.Database
                         Else
                             ' With no primary company an empty company is used, so reading
                             ' CompanyName below never goes through Nothing.
-                            CType(dl, PersonPart).PrimaryCompany = AddressBook.Company.Create(Provider)
+                            CType(dl, PersonPart).PrimaryCompany = GartaNia.Fundamentals.Model.AddressBook.Company.Create(Provider)
                         End If
                         CType(dl, PersonPart).CompanyName = CType(dl, PersonPart).PrimaryCompany.DisplayName
                         CType(dl, PersonPart).Disabled = CBool(dr.Disabled)
-                        c = AddressBook.Person.Create(Provider)
+                        c = GartaNia.Fundamentals.Model.AddressBook.Person.Create(Provider)
                         c.Disabled = CBool(dr.Disabled)
                         c.DisplayName = dr.DisplayName
                         c.ContactId = dr.PartRecordId
@@ -679,13 +679,13 @@ Namespace Model.Providers.Database
                 Do While dr.Read
                     If dr.PartTableId = TableId.Company Then 'Company
                         dl = New CompanyPart(Provider)
-                        c = AddressBook.Company.Create(Provider)
+                        c = GartaNia.Fundamentals.Model.AddressBook.Company.Create(Provider)
                         c.DisplayName = dr.DisplayName
                         c.ContactId = dr.PartRecordId
                         CType(dl, CompanyPart)(True) = c
                     ElseIf dr.PartTableId = TableId.Person Then 'Person
                         dl = New PersonPart(Provider)
-                        c = AddressBook.Person.Create(Provider)
+                        c = GartaNia.Fundamentals.Model.AddressBook.Person.Create(Provider)
                         c.DisplayName = dr.DisplayName
                         c.ContactId = dr.PartRecordId
                         With CType(c, Fundamentals.Model.AddressBook.Person)
@@ -1307,14 +1307,14 @@ Namespace Model.Providers.Database
                 Do While dr.Read
                     If dr.TableId = TableId.Company Then 'Company
                         pr = New CompanyPart(Provider)
-                        c = AddressBook.Company.Create(Provider)
+                        c = GartaNia.Fundamentals.Model.AddressBook.Company.Create(Provider)
                         c.DisplayName = dr.DisplayName
                         c.ContactId = dr.Id
                         CType(pr, CompanyPart)(True) = c
                         CType(pr, CompanyPart).DisplayName = dr.DisplayName
                     ElseIf dr.TableId = TableId.Person Then 'Person
                         pr = New PersonPart(Provider)
-                        c = AddressBook.Person.Create(Provider)
+                        c = GartaNia.Fundamentals.Model.AddressBook.Person.Create(Provider)
                         c.DisplayName = dr.DisplayName
                         c.ContactId = dr.Id
                         With CType(c, AddressBook.Person)

@@ -651,7 +651,7 @@ Namespace Model.Providers.Database
             ObjectData.CreatedBy_Name = String.Empty
 
             Dim cUserInformation As Users.UserInformation
-            cUserInformation = Users.UserInformation.LoadById(Provider, dr.CreatedBy, ObjectData.CreatedBy_Name)
+            cUserInformation = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, ObjectData.CreatedBy_Name)
             If cUserInformation IsNot Nothing Then ObjectData.CreatedBy_DisplayName = cUserInformation.DisplayName
         End Sub
 
@@ -662,7 +662,7 @@ Namespace Model.Providers.Database
             ' 0, 2 or -1 gives Allowed = False.
             ObjectData.Allowed = dr.Allow = 1
             ObjectData.CreatedBy_Name = String.Empty
-            ObjectData.CreatedBy_DisplayName = Users.UserInformation.LoadById(Provider, dr.CreatedBy, ObjectData.CreatedBy_Name).DisplayName
+            ObjectData.CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, ObjectData.CreatedBy_Name).DisplayName
         End Sub
 
         ''' <summary>
@@ -679,12 +679,12 @@ Namespace Model.Providers.Database
             ObjectData.InheritedName = dr.InheritedName
             ObjectData.InheritedType = dr.InheritedType
             If ObjectData.InheritedType = 22 AndAlso (ObjectData.InheritedName = "@General_Global" OrElse ObjectData.InheritedName = "@General_MailTemplates" OrElse ObjectData.InheritedName = "@General_ReportTemplates") Then
-                ObjectData.InheritedName = GetLabel(ObjectData.InheritedName, DatabaseProvider)
+                ObjectData.InheritedName = GartaNia.Fundamentals.Label.GetLabel(ObjectData.InheritedName, DatabaseProvider)
             End If
             ObjectData.Name = dr.Name
             ObjectData.RoleName = dr.RoleName
             ObjectData.CreatedBy_Name = String.Empty
-            ObjectData.CreatedBy_DisplayName = Users.UserInformation.LoadById(Provider, dr.CreatedBy, ObjectData.CreatedBy_Name).DisplayName
+            ObjectData.CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, ObjectData.CreatedBy_Name).DisplayName
         End Sub
 
         Private Sub FillProperties(ObjectData As OrganizationalPermission, dr As PermissionGroupLoadById)
@@ -694,7 +694,7 @@ Namespace Model.Providers.Database
             ObjectData.InheritedFromId = dr.InheritedId
             ObjectData.RoleId = dr.RoleId
             ObjectData.CreatedBy_Name = String.Empty
-            ObjectData.CreatedBy_DisplayName = Users.UserInformation.LoadById(Provider, dr.CreatedBy, ObjectData.CreatedBy_Name).DisplayName
+            ObjectData.CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, ObjectData.CreatedBy_Name).DisplayName
         End Sub
 
         ''' <summary>
@@ -721,14 +721,14 @@ Namespace Model.Providers.Database
             ObjectData.InheritedFromId = dr.InheritedFromId
             ' Unlike the allowable overload, every inherited name is passed through GetLabel here,
             ' whatever InheritedType holds.
-            ObjectData.InheritedName = GetLabel(dr.InheritedName, DatabaseProvider)
+            ObjectData.InheritedName = GartaNia.Fundamentals.Label.GetLabel(dr.InheritedName, DatabaseProvider)
             ObjectData.InheritedType = dr.InheritedType
             ObjectData.Name = dr.Name
             ObjectData.RoleName = dr.RoleName
             ObjectData.CreatedBy_Name = String.Empty
 
             Dim cUserInformation As Users.UserInformation
-            cUserInformation = Users.UserInformation.LoadById(Provider, dr.CreatedBy, ObjectData.CreatedBy_Name)
+            cUserInformation = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, ObjectData.CreatedBy_Name)
             If cUserInformation IsNot Nothing Then ObjectData.CreatedBy_DisplayName = cUserInformation.DisplayName
         End Sub
 
@@ -814,7 +814,7 @@ Namespace Model.Providers.Database
             Dim nodeTyp As NodeType = NodeType       'Here: ou or ordn
             Dim nodeTableId As Enums.TableId = Enums.Convert.NodeTypeToTableId(nodeTyp, True)
 
-            Dim cUser As Users.User = Users.User.LoadById(Provider, userId, False, False)
+            Dim cUser As GartaNia.Fundamentals.Model.Users.User = GartaNia.Fundamentals.Model.Users.User.LoadById(Provider, userId, False, False)
             Dim result As New GartaNiaObjectList(Of Model.Permission.Permission)
 
             Try

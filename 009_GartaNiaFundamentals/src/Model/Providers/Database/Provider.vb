@@ -65,7 +65,8 @@ Namespace Model.Providers.Database
         ''' is copied once here, so later changes to the context do not reach this instance.
         ''' </summary>
         Private Sub New(ByVal identity As IIdentity, Optional ByVal isAdmin As Boolean = False)
-            MyBase.New(isAdmin:=isAdmin)
+            MyBase.New(isAdmin)
+            Me._IsAdmin = isAdmin
             If ApplicationContext.CurrentDatabase Is Nothing OrElse String.IsNullOrEmpty(ApplicationContext.CurrentDatabase.ConnectionString) Then
                 Throw New ApplicationException("The current DatabaseApplicationContext has not been set. Always set the current ApplicationContext before using the GartaNia Model.")
             End If
@@ -174,7 +175,7 @@ Namespace Model.Providers.Database
         ''' ("Connection Timeout", "600") gives "Server=a;Encrypt=True;Connection Timeout=600".
         ''' </summary>
         Public Shared Function ConnectionStringSetSectionValue(ByVal sourceConnectionString As String, ByVal sectionName As String, ByVal sectionValue As String) As String
-            Dim newConnectionString As New Text.StringBuilder
+            Dim newConnectionString As New System.Text.StringBuilder
             Try
                 Dim parts As String() = sourceConnectionString.Split(";")
                 Dim wroteConnectionTimeoutToNewConnectionString As Boolean = False
@@ -808,7 +809,7 @@ Namespace Model.Providers.Database
         End Property
 #End Region
 #Region "Indexing"
-        Private _DocumentIndexing As Indexing.DocumentIndexing
+        Private _DocumentIndexing As GartaNia.Fundamentals.Model.Indexing.DocumentIndexing
         Public Overrides ReadOnly Property DocumentIndexing() As Providers.Indexing.DocumentIndexing
             Get
                 If _DocumentIndexing Is Nothing Then
@@ -817,7 +818,7 @@ Namespace Model.Providers.Database
                 Return _DocumentIndexing
             End Get
         End Property
-        Private _UnusedIndexes As Indexing.UnusedIndexes
+        Private _UnusedIndexes As GartaNia.Fundamentals.Model.Indexing.UnusedIndexes
         Public Overrides ReadOnly Property UnusedIndexes() As Providers.Indexing.UnusedIndexes
             Get
                 If _UnusedIndexes Is Nothing Then
@@ -826,7 +827,7 @@ Namespace Model.Providers.Database
                 Return _UnusedIndexes
             End Get
         End Property
-        Private _DocumentIndexData As Indexing.DocumentIndexData
+        Private _DocumentIndexData As GartaNia.Fundamentals.Model.Indexing.DocumentIndexData
         Public Overrides ReadOnly Property DocumentIndexData() As Providers.Indexing.DocumentIndexData
             Get
                 If _DocumentIndexData Is Nothing Then
@@ -835,7 +836,7 @@ Namespace Model.Providers.Database
                 Return _DocumentIndexData
             End Get
         End Property
-        Private _DocumentIndexError As Indexing.DocumentIndexError
+        Private _DocumentIndexError As GartaNia.Fundamentals.Model.Indexing.DocumentIndexError
         Public Overrides ReadOnly Property DocumentIndexError() As Providers.Indexing.DocumentIndexError
             Get
                 If _DocumentIndexError Is Nothing Then
@@ -935,7 +936,7 @@ Namespace Model.Providers.Database
 #End Region
 #Region "Property"
         Private _Property As Database.MicrosoftOfficeProperty.Property
-        Public Overrides ReadOnly Property [Property]() As Providers.MicrosoftOfficeProperty.Property
+        Public Overrides ReadOnly Property [Property]() As GartaNia.Fundamentals.Model.Providers.MicrosoftOfficeProperty.Property
             Get
                 If _Property Is Nothing Then
                     _Property = New Database.MicrosoftOfficeProperty.Property(Me)
@@ -1253,7 +1254,7 @@ Namespace Model.Providers.Database
         End Property
 #End Region
 #Region "Localization"
-        Private _Label As Localization.Label
+        Private _Label As GartaNia.Fundamentals.Model.Localization.Label
         Public Overrides ReadOnly Property Label() As Providers.Localization.Label
             Get
                 If _Label Is Nothing Then
@@ -1262,7 +1263,7 @@ Namespace Model.Providers.Database
                 Return _Label
             End Get
         End Property
-        Private _LabelItem As Localization.LabelItem
+        Private _LabelItem As GartaNia.Fundamentals.Model.Localization.LabelItem
         Public Overrides ReadOnly Property LabelItem() As Providers.Localization.LabelItem
             Get
                 If _LabelItem Is Nothing Then
@@ -1271,7 +1272,7 @@ Namespace Model.Providers.Database
                 Return _LabelItem
             End Get
         End Property
-        Private _CustomLabelItem As Localization.CustomLabelItem
+        Private _CustomLabelItem As GartaNia.Fundamentals.Model.Localization.CustomLabelItem
         Public Overrides ReadOnly Property CustomLabelItem() As Providers.Localization.CustomLabelItem
             Get
                 If _CustomLabelItem Is Nothing Then
@@ -1280,7 +1281,7 @@ Namespace Model.Providers.Database
                 Return _CustomLabelItem
             End Get
         End Property
-        Private _CustomLabelItemChangeLog As Localization.CustomLabelItemChangeLog
+        Private _CustomLabelItemChangeLog As GartaNia.Fundamentals.Model.Localization.CustomLabelItemChangeLog
         Public Overrides ReadOnly Property CustomLabelItemChangeLog() As Providers.Localization.CustomLabelItemChangeLog
             Get
                 If _CustomLabelItemChangeLog Is Nothing Then
@@ -1802,7 +1803,7 @@ Namespace Model.Providers.Database
         End Property
 #End Region
 #Region "Country"
-        Private _LicenseManager_Country As LicenseManager.Country
+        Private _LicenseManager_Country As GartaNia.Fundamentals.Model.LicenseManager.Country
         Public Overrides ReadOnly Property LicenseManager_Country() As Providers.LicenseManager.Country
             Get
                 If _LicenseManager_Country Is Nothing Then
@@ -4228,6 +4229,73 @@ Namespace Model.Providers.Database
                 Return False
             End Function
 
+
+            ''' <summary>
+            ''' The wrapper's reader and typed column getters by ordinal, for the wrappers that read
+            ''' the row directly instead of through GartaNiaDB; each hands on to GartaNiaDB.
+            ''' </summary>
+            Protected ReadOnly Property SQLDataReader As Microsoft.Data.SqlClient.SqlDataReader
+                Get
+                    Return GartaNiaDB.SQLDataReader
+                End Get
+            End Property
+
+            Protected Function GetInteger(ByVal fieldOrdinal As Integer) As Integer
+                Return GartaNiaDB.GetInteger(fieldOrdinal)
+            End Function
+
+            Protected Function GetInteger(ByVal fieldOrdinal As Integer, ByVal nullValue As Integer) As Integer
+                Return GartaNiaDB.GetInteger(fieldOrdinal, nullValue)
+            End Function
+
+            Protected Function GetIntegerButZeroNotConsiderAsNull(ByVal fieldOrdinal As Integer, ByVal nullValue As Integer) As Integer
+                Return GartaNiaDB.GetIntegerButZeroNotConsiderAsNull(fieldOrdinal, nullValue)
+            End Function
+
+            Protected Function [GetString](ByVal fieldOrdinal As Integer) As String
+                Return GartaNiaDB.GetString(fieldOrdinal)
+            End Function
+
+            Protected Function [GetString](ByVal fieldOrdinal As Integer, ByVal nullValue As String) As String
+                Return GartaNiaDB.GetString(fieldOrdinal, nullValue)
+            End Function
+
+            Protected Function GetBoolean(ByVal fieldOrdinal As Integer) As Boolean
+                Return GartaNiaDB.GetBoolean(fieldOrdinal)
+            End Function
+
+            Protected Function GetBoolean(ByVal fieldOrdinal As Integer, ByVal nullValue As Boolean) As Boolean
+                Return GartaNiaDB.GetBoolean(fieldOrdinal, nullValue)
+            End Function
+
+            Protected Function GetDateTime(ByVal fieldOrdinal As Integer) As DateTime
+                Return GartaNiaDB.GetDateTime(fieldOrdinal)
+            End Function
+
+            Protected Function GetDateTimeNullable(ByVal fieldOrdinal As Integer) As DateTime?
+                Return GartaNiaDB.GetDateTimeNullable(fieldOrdinal)
+            End Function
+
+            Protected Function GetDouble(ByVal fieldOrdinal As Integer) As Double
+                Return GartaNiaDB.GetDouble(fieldOrdinal)
+            End Function
+
+            Protected Function GetDecimal(ByVal fieldOrdinal As Integer) As Decimal
+                Return GartaNiaDB.GetDecimal(fieldOrdinal)
+            End Function
+
+            Protected Function GetLong(ByVal fieldOrdinal As Integer) As Long
+                Return GartaNiaDB.GetLong(fieldOrdinal)
+            End Function
+
+            Protected Function GetGuid(ByVal fieldOrdinal As Integer) As Guid
+                Return GartaNiaDB.GetGuid(fieldOrdinal)
+            End Function
+
+            Protected Function GetByteArray(ByVal fieldOrdinal As Integer) As Byte()
+                Return GartaNiaDB.GetByteArray(fieldOrdinal)
+            End Function
+
         End Class
 
         ''' <summary>
@@ -4279,78 +4347,78 @@ Namespace Model.Providers.Database
             ''' such column. No default value is returned in that case.
             ''' </summary>
             Public Function [GetString](ByVal FieldName As String) As String
-                Return Null2Str(SQLDataReader(FieldName), "")
+                Return GartaNia.Fundamentals.General.Null2Str(SQLDataReader(FieldName), "")
             End Function
             Public Function [GetString](ByVal FieldName As String, ByVal NullValue As String) As String
-                Return Null2Str(SQLDataReader(FieldName), NullValue)
+                Return GartaNia.Fundamentals.General.Null2Str(SQLDataReader(FieldName), NullValue)
             End Function
             Public Function [GetString](ByVal FieldOrdinal As Integer) As String
                 Return [GetString](FieldOrdinal, "")
             End Function
             Public Function [GetString](ByVal FieldOrdinal As Integer, ByVal NullValue As String) As String
-                Return Null2Str(_SQLDataReader(FieldOrdinal), NullValue)
+                Return GartaNia.Fundamentals.General.Null2Str(_SQLDataReader(FieldOrdinal), NullValue)
             End Function
 
             Public Function GetInteger(ByVal FieldName As String) As Integer
-                Return Null2Int(SQLDataReader(FieldName), 0)
+                Return GartaNia.Fundamentals.General.Null2Int(SQLDataReader(FieldName), 0)
             End Function
             Public Function GetInteger(ByVal FieldName As String, ByVal NullValue As Integer) As Integer
-                Return Null2Int(SQLDataReader(FieldName), NullValue)
+                Return GartaNia.Fundamentals.General.Null2Int(SQLDataReader(FieldName), NullValue)
             End Function
             Public Function GetInteger(ByVal FieldOrdinal As Integer) As Integer
                 Return GetInteger(FieldOrdinal, 0)
             End Function
             Public Function GetInteger(ByVal FieldOrdinal As Integer, ByVal NullValue As Integer) As Integer
-                Return Null2Int(_SQLDataReader(FieldOrdinal), NullValue)
+                Return GartaNia.Fundamentals.General.Null2Int(_SQLDataReader(FieldOrdinal), NullValue)
             End Function
             Public Function GetIntegerButZeroNotConsiderAsNull(ByVal FieldOrdinal As Integer, ByVal NullValue As Integer) As Integer
-                Return Null2IntButZeroNotConsiderAsNull(_SQLDataReader(FieldOrdinal), NullValue)
+                Return GartaNia.Fundamentals.General.Null2IntButZeroNotConsiderAsNull(_SQLDataReader(FieldOrdinal), NullValue)
             End Function
 
             Public Function GetShort(ByVal FieldName As String) As Short
-                Return Null2Short(SQLDataReader(FieldName), 0)
+                Return GartaNia.Fundamentals.General.Null2Short(SQLDataReader(FieldName), 0)
             End Function
             Public Function GetShort(ByVal FieldName As String, ByVal NullValue As Short) As Short
-                Return Null2Short(SQLDataReader(FieldName), NullValue)
+                Return GartaNia.Fundamentals.General.Null2Short(SQLDataReader(FieldName), NullValue)
             End Function
             Public Function GetShort(ByVal FieldOrdinal As Integer) As Short
                 Return GetShort(FieldOrdinal, 0)
             End Function
             Public Function GetShort(ByVal FieldOrdinal As Integer, ByVal NullValue As Short) As Short
-                Return Null2Short(_SQLDataReader(FieldOrdinal), NullValue)
+                Return GartaNia.Fundamentals.General.Null2Short(_SQLDataReader(FieldOrdinal), NullValue)
             End Function
 
             Public Function GetBoolean(ByVal FieldName As String) As Boolean
-                Return Null2Bool(SQLDataReader(FieldName), False)
+                Return GartaNia.Fundamentals.General.Null2Bool(SQLDataReader(FieldName), False)
             End Function
             Public Function GetBoolean(ByVal FieldName As String, ByVal NullValue As Boolean) As Boolean
-                Return Null2Bool(SQLDataReader(FieldName), NullValue)
+                Return GartaNia.Fundamentals.General.Null2Bool(SQLDataReader(FieldName), NullValue)
             End Function
             Public Function GetBoolean(ByVal FieldOrdinal As Integer) As Boolean
                 Return GetBoolean(FieldOrdinal, False)
             End Function
             Public Function GetBoolean(ByVal FieldOrdinal As Integer, ByVal NullValue As Boolean) As Boolean
-                Return Null2Bool(_SQLDataReader(FieldOrdinal), NullValue)
+                Return GartaNia.Fundamentals.General.Null2Bool(_SQLDataReader(FieldOrdinal), NullValue)
             End Function
 
             Public Function GetDecimal(ByVal FieldOrdinal As Integer) As Decimal
                 Return GetDecimal(FieldOrdinal, 0)
             End Function
             Public Function GetDecimal(ByVal FieldOrdinal As Integer, ByVal NullValue As Decimal) As Decimal
-                Return Null2Dcml(_SQLDataReader(FieldOrdinal), NullValue)
+                Return GartaNia.Fundamentals.General.Null2Dcml(_SQLDataReader(FieldOrdinal), NullValue)
             End Function
 
             Public Function GetDouble(ByVal FieldName As String) As Double
-                Return Null2Dbl(SQLDataReader(FieldName), 0)
+                Return GartaNia.Fundamentals.General.Null2Dbl(SQLDataReader(FieldName), 0)
             End Function
             Public Function GetDouble(ByVal FieldName As String, ByVal NullValue As Double) As Double
-                Return Null2Dbl(SQLDataReader(FieldName), NullValue)
+                Return GartaNia.Fundamentals.General.Null2Dbl(SQLDataReader(FieldName), NullValue)
             End Function
             Public Function GetDouble(ByVal FieldOrdinal As Integer) As Double
                 Return GetDouble(FieldOrdinal, 0)
             End Function
             Public Function GetDouble(ByVal FieldOrdinal As Integer, ByVal NullValue As Double) As Double
-                Return Null2Dbl(_SQLDataReader(FieldOrdinal), NullValue)
+                Return GartaNia.Fundamentals.General.Null2Dbl(_SQLDataReader(FieldOrdinal), NullValue)
             End Function
 
             ''' <summary>
@@ -4358,16 +4426,16 @@ Namespace Model.Providers.Database
             ''' FixObjectForConvertingToDouble before the conversion.
             ''' </summary>
             Public Function GetDoubleFromString(ByVal FieldName As String) As Double
-                Return Null2Dbl(FixObjectForConvertingToDouble(SQLDataReader(FieldName)), 0)
+                Return GartaNia.Fundamentals.General.Null2Dbl(FixObjectForConvertingToDouble(SQLDataReader(FieldName)), 0)
             End Function
             Public Function GetDoubleFromString(ByVal FieldName As String, ByVal NullValue As Double) As Double
-                Return Null2Dbl(FixObjectForConvertingToDouble(SQLDataReader(FieldName)), NullValue)
+                Return GartaNia.Fundamentals.General.Null2Dbl(FixObjectForConvertingToDouble(SQLDataReader(FieldName)), NullValue)
             End Function
             Public Function GetDoubleFromString(ByVal FieldOrdinal As Integer) As Double
                 Return GetDoubleFromString(FieldOrdinal, 0)
             End Function
             Public Function GetDoubleFromString(ByVal FieldOrdinal As Integer, ByVal NullValue As Double) As Double
-                Return Null2Dbl(FixObjectForConvertingToDouble(_SQLDataReader(FieldOrdinal)), NullValue)
+                Return GartaNia.Fundamentals.General.Null2Dbl(FixObjectForConvertingToDouble(_SQLDataReader(FieldOrdinal)), NullValue)
             End Function
             ''' <summary>
             ''' Prepares a formatted number string for conversion. It removes spaces, non-breaking
@@ -4394,42 +4462,42 @@ Namespace Model.Providers.Database
             End Function
 
             Public Function GetLong(ByVal FieldName As String) As Long
-                Return Null2Lng(SQLDataReader(FieldName), 0)
+                Return GartaNia.Fundamentals.General.Null2Lng(SQLDataReader(FieldName), 0)
             End Function
             Public Function GetLong(ByVal FieldName As String, ByVal NullValue As Long) As Long
-                Return Null2Lng(SQLDataReader(FieldName), NullValue)
+                Return GartaNia.Fundamentals.General.Null2Lng(SQLDataReader(FieldName), NullValue)
             End Function
             Public Function GetLong(ByVal FieldOrdinal As Integer) As Long
                 Return GetLong(FieldOrdinal, 0)
             End Function
             Public Function GetLong(ByVal FieldOrdinal As Integer, ByVal NullValue As Long) As Long
-                Return Null2Lng(_SQLDataReader(FieldOrdinal), NullValue)
+                Return GartaNia.Fundamentals.General.Null2Lng(_SQLDataReader(FieldOrdinal), NullValue)
             End Function
 
             Public Function GetByteArray(ByVal fieldName As String) As Byte()
-                Return Null2ByteArray(SQLDataReader(fieldName))
+                Return GartaNia.Fundamentals.General.Null2ByteArray(SQLDataReader(fieldName))
             End Function
             Public Function GetByteArray(ByVal fieldName As String, ByVal nullValue As Byte()) As Byte()
-                Return Null2ByteArray(SQLDataReader(fieldName))
+                Return GartaNia.Fundamentals.General.Null2ByteArray(SQLDataReader(fieldName))
             End Function
             Public Function GetByteArray(ByVal fieldOrdinal As Integer) As Byte()
-                Return Null2ByteArray(SQLDataReader(fieldOrdinal))
+                Return GartaNia.Fundamentals.General.Null2ByteArray(SQLDataReader(fieldOrdinal))
             End Function
             Public Function GetByteArray(ByVal fieldOrdinal As Integer, ByVal nullValue As Byte()) As Byte()
-                Return Null2ByteArray(SQLDataReader(fieldOrdinal))
+                Return GartaNia.Fundamentals.General.Null2ByteArray(SQLDataReader(fieldOrdinal))
             End Function
 
             Public Function GetGuid(ByVal fieldName As String) As Guid
-                Return Null2Guid(SQLDataReader(fieldName))
+                Return GartaNia.Fundamentals.General.Null2Guid(SQLDataReader(fieldName))
             End Function
             Public Function GetGuid(ByVal fieldName As String, ByVal nullValue As Guid) As Guid
-                Return Null2Guid(SQLDataReader(fieldName))
+                Return GartaNia.Fundamentals.General.Null2Guid(SQLDataReader(fieldName))
             End Function
             Public Function GetGuid(ByVal fieldOrdinal As Integer) As Guid
-                Return Null2Guid(SQLDataReader(fieldOrdinal))
+                Return GartaNia.Fundamentals.General.Null2Guid(SQLDataReader(fieldOrdinal))
             End Function
             Public Function GetGuid(ByVal fieldOrdinal As Integer, ByVal nullValue As Guid) As Guid
-                Return Null2Guid(SQLDataReader(fieldOrdinal))
+                Return GartaNia.Fundamentals.General.Null2Guid(SQLDataReader(fieldOrdinal))
             End Function
 
             Public Function Read() As Boolean

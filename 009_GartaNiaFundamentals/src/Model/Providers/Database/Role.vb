@@ -860,7 +860,7 @@ Namespace Model.Providers.Database
         ''' prefix in each row's OuItemPath is then swapped for a display name, so paths read from
         ''' the item downward.
         ''' </summary>
-        Public Overrides Function LoadRolesForItem(ByVal searchQuery As RoleForItemSearchQuery) As GartaNiaObjectList(Of RoleForItemSearchEntry)
+        Public Overrides Function LoadRolesForItem(ByVal searchQuery As RoleForItemSearchQuery) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Permission.RoleForItemSearchEntry)
             Dim res As GartaNiaObjectList(Of RoleForItemSearchEntry) = New GartaNiaObjectList(Of RoleForItemSearchEntry)
             Dim dr As Role_LoadRolesForItem = Nothing
 
@@ -882,7 +882,7 @@ Namespace Model.Providers.Database
                 ' This picks the row for the queried item itself, matched on both record id and
                 ' table id. Its path is the prefix shared by the other rows, and it is replaced by
                 ' a readable name below.
-                Dim obj As RoleForItemSearchEntry = res.Where(Function(o) o.OuItemId = searchQuery.RecordId AndAlso o.TableId = searchQuery.TableId).FirstOrDefault()
+                Dim obj As GartaNia.Fundamentals.Model.Permission.RoleForItemSearchEntry = res.Where(Function(o) o.OuItemId = searchQuery.RecordId AndAlso o.TableId = searchQuery.TableId).FirstOrDefault()
 
                 If Not obj Is Nothing Then
                     ouItemPath = obj.OuItemPath
@@ -902,7 +902,7 @@ Namespace Model.Providers.Database
                     ' prefix, and replacing an empty path would throw from String.Replace.
                     If Not String.IsNullOrEmpty(ouItemPath) AndAlso
                             Not String.IsNullOrEmpty(ouItemName) Then
-                        For Each mgtObject As RoleForItemSearchEntry In res
+                        For Each mgtObject As GartaNia.Fundamentals.Model.Permission.RoleForItemSearchEntry In res
                             ' String.Replace swaps every occurrence, not only the leading one.
                             ' With ouItemPath "A\B" and ouItemName "Sales", a row path "A\B\C"
                             ' becomes "Sales\C". A path that contains "A\B" again further along is
@@ -927,7 +927,7 @@ Namespace Model.Providers.Database
                             ' turns "A\B\C" into "Sales\C" rather than "SalesC".
                             If ouItemPath.EndsWith("\") Then ouItemPath = ouItemPath.TrimEnd("\"c)
 
-                            For Each mgtObject As RoleForItemSearchEntry In res
+                            For Each mgtObject As GartaNia.Fundamentals.Model.Permission.RoleForItemSearchEntry In res
                                 mgtObject.OuItemPath = mgtObject.OuItemPath.Replace(ouItemPath, ouItemName)
                             Next
                         End If
@@ -1022,7 +1022,7 @@ Namespace Model.Providers.Database
         ''' instead of the name column. The role is always built as an OrganizationalRole carrying
         ''' only id, name and description.
         ''' </summary>
-        Private Sub FillProperties(ByVal objectData As RoleForItemSearchEntry, ByVal dr As Role_LoadRolesForItem)
+        Private Sub FillProperties(ByVal objectData As GartaNia.Fundamentals.Model.Permission.RoleForItemSearchEntry, ByVal dr As Role_LoadRolesForItem)
             objectData.Type = CType(dr.Type, RoleForItemSearchQueryType)
             objectData.AssignedToId = dr.GroupUserId
 

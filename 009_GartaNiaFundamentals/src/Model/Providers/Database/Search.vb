@@ -38,7 +38,7 @@ Namespace Model.Providers.Database
         ''' The search object is updated as well: MoreResultsPresent, PageCount and, with synonyms
         ''' on, its text and Phonetic flag.
         ''' </summary>
-        Public Overloads Overrides Function PerformSearch(search As Model.Search, documentIdString As String, fileIdString As String, fileFolderIdString As String, ouFolderIDString As String) As GartaNiaObjectList(Of SearchResult)
+        Public Overloads Overrides Function PerformSearch(search As Model.Search, documentIdString As String, fileIdString As String, fileFolderIdString As String, ouFolderIDString As String) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.SearchResult)
 
             Dim dir As PerformSearch_Wrapper
 
@@ -134,7 +134,7 @@ Namespace Model.Providers.Database
                 While dir.Read()
                     recordString = String.Empty
 
-                    Dim sr As SearchResult
+                    Dim sr As GartaNia.Fundamentals.Model.SearchResult
                     ' Each row is one hit from one of four tables; any other table id aborts the
                     ' whole search with an exception.
                     Select Case CType(dir.tableid, TableId)
@@ -198,7 +198,7 @@ Namespace Model.Providers.Database
                     sr.RecordId = dir.recordid
                     sr.LastEdited = dir.lastedited
                     sr.LastEditedById = dir.lasteditedBy
-                    sr.LastEditedBy = Users.UserInformation.LoadById(Provider, dir.lasteditedBy, "SpeedIndex_Search doesn't return Name")
+                    sr.LastEditedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dir.lasteditedBy, "SpeedIndex_Search doesn't return Name")
                     sr.Summary = dir.summary
                     sr.IsPublishedOnExternalSite = dir.IsPublishedOnExternalSite
 
@@ -259,7 +259,7 @@ Namespace Model.Providers.Database
                 End While
 
                 'Sorting
-                Dim sortingLogicValue = DirectCast(Setting.Setting.LoadBySettingId(DatabaseProvider, SettingEnum.System_Ordning_onsesSogning), DropDownValueNew)(TypeSetting.UserSetting)
+                Dim sortingLogicValue = DirectCast(GartaNia.Fundamentals.Model.Setting.Setting.LoadBySettingId(DatabaseProvider, SettingEnum.System_Ordning_onsesSogning), DropDownValueNew)(TypeSetting.UserSetting)
 
                 ' Results are re-sorted by display name only when the system setting selects
                 ' alphanumeric ordering and the search sorts by title; every other combination
@@ -332,7 +332,7 @@ Namespace Model.Providers.Database
         ''' Copies one search row into a Document. Each call looks up user information three times,
         ''' and once more when the row carries a version.
         ''' </summary>
-        Private Sub FillProperties(ByVal ObjectData As Document, ByVal dr As PerformSearch_Wrapper)
+        Private Sub FillProperties(ByVal ObjectData As GartaNia.Fundamentals.Model.Document, ByVal dr As PerformSearch_Wrapper)
 
             With ObjectData
                 .Id = dr.recordid
@@ -355,12 +355,12 @@ Namespace Model.Providers.Database
                 .Created = dr.Created
                 .CreatedBy = dr.CreatedBy
                 .CreatedBy_Name = dr.CreatedBy_Name
-                .CreatedBy_DisplayName = Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+                .CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
 
                 .LastEdited = dr.lastedited
                 .LastEditedBy = dr.lasteditedBy
                 .LastEditedBy_Name = dr.LastEditedBy_Name
-                .LastEditedBy_DisplayName = Users.UserInformation.LoadById(Provider, dr.lasteditedBy, dr.LastEditedBy_Name).DisplayName
+                .LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.lasteditedBy, dr.LastEditedBy_Name).DisplayName
                 ' LastUsed is not read from the row; it is stamped with the time of this search.
                 .LastUsed = Date.Now()
 
@@ -372,7 +372,7 @@ Namespace Model.Providers.Database
                 .Published = dr.Published
                 .PublishedBy = dr.PublishedBy
                 .PublishedBy_Name = dr.PublishedBy_Name
-                .PublishedBy_DisplayName = Users.UserInformation.LoadById(Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
+                .PublishedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
 
                 ' IsOffline arrives as an integer, and any nonzero value counts as offline.
                 .IsOffline = dr.IsOffline <> 0
@@ -391,7 +391,7 @@ Namespace Model.Providers.Database
                         .Created = dr.vCreated
                         .CreatedById = dr.vCreatedBy
                         .CreatedByName = dr.vCreatedBy_Name
-                        .CreatedBy = Users.UserInformation.LoadById(Provider, dr.vCreatedBy, dr.vCreatedBy_Name)
+                        .CreatedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.vCreatedBy, dr.vCreatedBy_Name)
 
                         .DocumentId = dr.RefDocumentId
                         .MajorVersion = dr.MajorVersion
@@ -894,7 +894,7 @@ Namespace Model.Providers.Database
                             operator1 = ""
                             token = """"
                             state = "quote"
-                        ElseIf (Convert.ToInt32(currentChar(0)) < Convert.ToInt32("0"c) AndAlso Not currentChar.Equals("*") AndAlso Not currentChar.Equals("&") AndAlso Not currentChar.Equals(".")) AndAlso Not currentChar.Equals(",") Then
+                        ElseIf (System.Convert.ToInt32(currentChar(0)) < System.Convert.ToInt32("0"c) AndAlso Not currentChar.Equals("*") AndAlso Not currentChar.Equals("&") AndAlso Not currentChar.Equals(".")) AndAlso Not currentChar.Equals(",") Then
                             ' start state: ignore any characters we don't know what to do with.
                             Continue While
                         Else
@@ -909,7 +909,7 @@ Namespace Model.Providers.Database
                     ' covers digits, letters and punctuation such as ":" or "@"; below "0" only
                     ' "*", "&", "." and "," do. A "-" or "+" inside a term is kept, so "e-mail"
                     ' stays one term.
-                    If (Convert.ToInt32(currentChar(0)) >= Convert.ToInt32("0"c)) OrElse currentChar.Equals("*") OrElse currentChar.Equals("&") OrElse currentChar.Equals(".") OrElse currentChar.Equals(",") Then
+                    If (System.Convert.ToInt32(currentChar(0)) >= System.Convert.ToInt32("0"c)) OrElse currentChar.Equals("*") OrElse currentChar.Equals("&") OrElse currentChar.Equals(".") OrElse currentChar.Equals(",") Then
                         ' letters and numbers change us from start state.
                         token += currentChar
                     ElseIf (currentChar.Equals("-") Or currentChar.Equals("+")) AndAlso Not lastChar.Equals(" ") Then
@@ -936,7 +936,7 @@ Namespace Model.Providers.Database
                         'quote
                         token = """"
                         state = "quote"
-                    ElseIf (Convert.ToInt32(currentChar(0)) >= Convert.ToInt32("0"c)) OrElse currentChar.Equals("*") OrElse currentChar.Equals("&") OrElse currentChar.Equals(".") OrElse currentChar.Equals(",") Then
+                    ElseIf (System.Convert.ToInt32(currentChar(0)) >= System.Convert.ToInt32("0"c)) OrElse currentChar.Equals("*") OrElse currentChar.Equals("&") OrElse currentChar.Equals(".") OrElse currentChar.Equals(",") Then
                         token = currentChar
                         state = "token"
                     Else
@@ -1346,7 +1346,7 @@ Namespace Model.Providers.Database
         ''' </summary>
         Private Shared Function GetPermissionGroupQuery(ByVal groupIdList As List(Of String)) As String
 
-            Dim newGroupIdList = groupIdList.Select(Function(s) Convert.ToInt32(s)).Distinct().OrderBy(Function(n) n).ToList()
+            Dim newGroupIdList = groupIdList.Select(Function(s) System.Convert.ToInt32(s)).Distinct().OrderBy(Function(n) n).ToList()
             Dim identSets As New List(Of (Integer, Integer))
             For Each item In newGroupIdList
                 ' The ids are sorted ascending, so an id one above the end of an existing range
@@ -1417,7 +1417,7 @@ Namespace Model.Providers.Database
         ''' </summary>
         Private Shared Function GetPermissionGroupQueryXFilter(ByVal groupIdList As List(Of String)) As String
 
-            Dim newGroupIdList = groupIdList.Select(Function(s) Convert.ToInt32(s)).Distinct().OrderBy(Function(n) n).ToList()
+            Dim newGroupIdList = groupIdList.Select(Function(s) System.Convert.ToInt32(s)).Distinct().OrderBy(Function(n) n).ToList()
             Dim groupIdsWithoutSequence = New List(Of Integer)
             Dim formatedXFilter = " orword ""perm_groupid::{0}~~{0}"""
             Dim xFilter = "xfilter({0})"

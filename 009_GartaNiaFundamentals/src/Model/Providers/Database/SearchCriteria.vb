@@ -455,10 +455,10 @@ Namespace Model.Providers.Database
                 ' without reading a column.
                 .Shared = True
                 .SearchPreference = ConvertStringToSearchUserPreferences(dr.SearchPreference, Name)
-                .CreatedBy_DisplayName = UserInformation.LoadById(Provider, dr.CreatedBy, "").DisplayName
+                .CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, "").DisplayName
                 .LastEditedBy = dr.LastEditedBy
                 .LastEdited = dr.LastEdited
-                Dim LastEditedInfo = UserInformation.LoadById(Provider, dr.LastEditedBy, "")
+                Dim LastEditedInfo = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, "")
                 If LastEditedInfo IsNot Nothing Then .LastEditedBy_DisplayName = LastEditedInfo.DisplayName
                 ' This result set has no type column (see its wrapper), so every shared criterion
                 ' is treated as a Search.
@@ -654,10 +654,10 @@ Namespace Model.Providers.Database
                 .Name = dr.Name
                 .Created = dr.Created
                 .CreatedBy = dr.CreatedBy
-                .CreatedBy_DisplayName = UserInformation.LoadById(Provider, dr.CreatedBy, "").DisplayName
+                .CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, "").DisplayName
                 .LastEdited = dr.LastEdited
                 .LastEditedBy = dr.LastEditedBy
-                .LastEditedBy_DisplayName = UserInformation.LoadById(Provider, dr.LastEditedBy, "").DisplayName
+                .LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, "").DisplayName
                 ' The integer is converted straight to the enum. A value with no matching member
                 ' is kept as it is, not rejected.
                 .SearchCriteriaType = CType(dr.SearchCriteriaType, SearchCriteriaType)

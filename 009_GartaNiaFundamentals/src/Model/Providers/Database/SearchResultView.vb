@@ -148,10 +148,10 @@ Public Class SearchResultView
     objectData.CreatedBy = dr.CreatedBy
     objectData.Created = dr.Created
     ' Two user lookups run for every row read, one for the creator and one for the last editor.
-    objectData.CreatedBy_DisplayName = UserInformation.LoadById(Provider, dr.CreatedBy, "").DisplayName
+    objectData.CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, "").DisplayName
     objectData.LastEditedBy = dr.LastEditedBy
     objectData.LastEdited = dr.LastEdited
-    objectData.LastEditedBy_DisplayName = UserInformation.LoadById(Provider, dr.LastEditedBy, "").DisplayName
+    objectData.LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, "").DisplayName
     ' Every view built by this provider is marked as a custom view, whatever the row contains.
     objectData.Type = SearchResultViewType.CustomView
 
@@ -167,10 +167,10 @@ Public Class SearchResultView
     objectData.Name = dr.Name
     objectData.CreatedBy = dr.CreatedBy
     objectData.Created = dr.Created
-    objectData.CreatedBy_DisplayName = UserInformation.LoadById(Provider, dr.CreatedBy, "").DisplayName
+    objectData.CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, "").DisplayName
     objectData.LastEditedBy = dr.LastEditedBy
     objectData.LastEdited = dr.LastEdited
-    objectData.LastEditedBy_DisplayName = UserInformation.LoadById(Provider, dr.LastEditedBy, "").DisplayName
+    objectData.LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, "").DisplayName
     objectData.Type = SearchResultViewType.CustomView
 
   End Sub
@@ -181,10 +181,10 @@ Public Class SearchResultView
       .Name = dr.Name
       .CreatedBy = dr.CreatedBy
       .Created = dr.Created
-      .CreatedBy_DisplayName = UserInformation.LoadById(Provider, dr.CreatedBy, "").DisplayName
+      .CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, "").DisplayName
       .LastEditedBy = dr.LastEditedBy
       .LastEdited = dr.LastEdited
-      .LastEditedBy_DisplayName = UserInformation.LoadById(Provider, dr.LastEditedBy, "").DisplayName
+      .LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, "").DisplayName
       .Shared = dr.Shared
       ' The column load runs while the LoadById reader is still open and adds one more query for
       ' each view loaded.
@@ -202,10 +202,10 @@ Public Class SearchResultView
     objectData.Created = dr.Created
     ' Only this lookup passes the @General_UnknownUser label as the third argument. Every other
     ' display-name lookup in this class passes an empty string.
-    objectData.CreatedBy_DisplayName = UserInformation.LoadById(Provider, dr.CreatedBy, Label.GetLabel("@General_UnknownUser", DatabaseProvider)).DisplayName
+    objectData.CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, Label.GetLabel("@General_UnknownUser", DatabaseProvider)).DisplayName
     objectData.LastEditedBy = dr.LastEditedBy
     objectData.LastEdited = dr.LastEdited
-    objectData.LastEditedBy_DisplayName = UserInformation.LoadById(Provider, dr.LastEditedBy, "").DisplayName
+    objectData.LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, "").DisplayName
     ' Each row costs a column query as well as two user lookups, so the work grows with the number
     ' of views the user has.
     objectData.Columns = DatabaseProvider.SearchResultViewColumn.LoadBySearchResultViewId(dr.SearchResultViewId)

@@ -280,7 +280,7 @@ Namespace Model.Providers.Database
                 If String.IsNullOrEmpty(valueAppVersion) Then
                     Return False
                 End If
-                Dim versionStored As New Version(valueAppVersion)
+                Dim versionStored As New GartaNia.Fundamentals.Model.LicenseManager.Reporting.Version(valueAppVersion)
                 If versionStored.Major <= 4 Then
                     If versionStored.Major <> 4 OrElse versionStored.Minor < 4 Then
                         Return False
@@ -329,7 +329,7 @@ Namespace Model.Providers.Database
                 End If
                 Try
                     Dim convertedLogMsg As String = "APIKey was changed"
-                    Model.Log.LogException.MultipleLog(DatabaseProvider, "1203740", convertedLogMsg, Log.ExceptionType.Client, False, 1)
+                    Model.Log.LogException.MultipleLog(DatabaseProvider, "1203740", convertedLogMsg, GartaNia.Fundamentals.Model.Log.ExceptionType.Client, False, 1)
                 Catch ex As Exception
                 End Try
                 AddValuesAsCandidateToResave(listOfCorrectedValues, NewAPIKeyValue)
@@ -341,7 +341,7 @@ Namespace Model.Providers.Database
                 End If
                 Try
                     Dim convertedLogMsg As String = String.Format("InstallaionId was changed from {0} to {1}", installationId.ToString(), license.InstallationId.ToString())
-                    Model.Log.LogException.MultipleLog(DatabaseProvider, "1203741", convertedLogMsg, Log.ExceptionType.Client, False, 1)
+                    Model.Log.LogException.MultipleLog(DatabaseProvider, "1203741", convertedLogMsg, GartaNia.Fundamentals.Model.Log.ExceptionType.Client, False, 1)
                 Catch ex As Exception
                 End Try
                 AddValuesAsCandidateToResave(listOfCorrectedValues, NewInstallationIdValue)

@@ -7,7 +7,7 @@ Namespace Model.Providers.Database
   ''' connection and hands back fully materialised objects.
   ''' </summary>
   Public Class SettingLog
-    Inherits GartaNia.Fundamentals.Model.Setting.SettingLog
+    Inherits Providers.Setting.SettingLog
 
     Public Sub New(ByVal provider As Provider)
       MyBase.New(provider)

@@ -909,7 +909,7 @@ Namespace Model.Providers.Database
       Try
         If GartaNia.Fundamentals.Model.General.Debug_CheckExistsDebugFile("DEBUG_120153.txt") = True Then
 
-          Dim sb As New Text.StringBuilder
+          Dim sb As New System.Text.StringBuilder
           sb.AppendLine(prefix)
 
           For Each subscription As GartaNia.Fundamentals.Model.Subscription.Subscription In subscriptionDict.Values
@@ -956,7 +956,7 @@ Namespace Model.Providers.Database
         .SubscriptionUsers = DatabaseProvider.SubscriptionUser.LoadBySubscriptionId(.SubscriptionId)
         ' OwnerDisplayName is read straight from the lookup result, so that lookup must return an
         ' object for every OwnerId in the result set.
-        .OwnerDisplayName = Users.UserInformation.LoadById(Provider, dr.OwnerId, "").DisplayName
+        .OwnerDisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.OwnerId, "").DisplayName
 
         If .TableId = Enums.TableId.DocumentTable Then
           .Name = dr.DocumentTitle

@@ -127,7 +127,7 @@ Namespace Model.Providers.Database
             ObjectData.UILastViewed = dr.UILastViewed
             ' Each follower row makes one more user lookup to get the display name, so a
             ' subscription with N followers costs N+1 queries.
-            ObjectData.UserName = Users.UserInformation.LoadById(Provider, dr.UserId, "").DisplayName
+            ObjectData.UserName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.UserId, "").DisplayName
         End Sub
 
         Private Function SubscriptionLoadBySubscriptionId_DR(subscriptionId As Integer) As SqlDataReader

@@ -61,7 +61,7 @@ Public Class TelleRaAddressBook
    ''' Returns the id from TelleRaAddressBook_Save, or 0 if none came back. Database and keyword
    ''' errors propagate to the caller.
    ''' </summary>
-   Public Overrides Function Save(telleRaAddressBook As AddressBook.TelleRaAddressBook, addressTypeName As String, phoneTypeName As String, faxTypeName As String, fileTypeName As String, emailTypeName As String, numberSeriesName As String, Range1OUFolder As Integer, Range2OUFolder As Integer, Range3OUFolder As Integer, Range4OUFolder As Integer, Range5OUFolder As Integer, Range6OUFolder As Integer, Range1ABList As Integer, Range2ABList As Integer, Range3ABList As Integer, Range4ABList As Integer, Range5ABList As Integer, Range6ABList As Integer, intreNote92earlier As Boolean) As Integer
+   Public Overrides Function Save(telleRaAddressBook As GartaNia.Fundamentals.Model.AddressBook.TelleRaAddressBook, addressTypeName As String, phoneTypeName As String, faxTypeName As String, fileTypeName As String, emailTypeName As String, numberSeriesName As String, Range1OUFolder As Integer, Range2OUFolder As Integer, Range3OUFolder As Integer, Range4OUFolder As Integer, Range5OUFolder As Integer, Range6OUFolder As Integer, Range1ABList As Integer, Range2ABList As Integer, Range3ABList As Integer, Range4ABList As Integer, Range5ABList As Integer, Range6ABList As Integer, intreNote92earlier As Boolean) As Integer
       Dim command As SqlCommand
       Dim connection As New SqlConnection(DatabaseProvider.ConnectionString)
       Dim companyId As Int32 = 0
@@ -141,7 +141,7 @@ Public Class TelleRaAddressBook
             connection.Open()
 
             command.ExecuteNonQuery()
-            companyId = Convert.ToInt32(command.Parameters("@ReturnId").Value)
+            companyId = System.Convert.ToInt32(command.Parameters("@ReturnId").Value)
 
             ' Keywords are linked only when the customer-group root exists and the procedure
             ' returned a positive id. Otherwise the record is saved without links.
@@ -164,7 +164,7 @@ Public Class TelleRaAddressBook
                      command.CommandType = CommandType.StoredProcedure
 
                      command.ExecuteNonQuery()
-                     itemId = Convert.ToInt32(command.Parameters("@ReturnId").Value)
+                     itemId = System.Convert.ToInt32(command.Parameters("@ReturnId").Value)
 
                      ' The new id is cached so later records with the same alias skip creation. A
                      ' zero id is cached too, so later records with this alias also reach the

@@ -29,11 +29,11 @@ Namespace Model.Providers.Database
         ''' <param name="moveToNodeType"></param>
         ''' <remarks></remarks>
         Public Overrides Sub Move(templateFolderId As Integer, moveToId As Integer, moveToNodeType As NodeType)
-            Dim sqlConnection As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
-            Dim sqlCommand As SqlClient.SqlCommand
+            Dim sqlConnection As New Microsoft.Data.SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
+            Dim sqlCommand As Microsoft.Data.SqlClient.SqlCommand
 
             ' Create command
-            sqlCommand = New SqlClient.SqlCommand("TemplateFolder_Move", sqlConnection)
+            sqlCommand = New Microsoft.Data.SqlClient.SqlCommand("TemplateFolder_Move", sqlConnection)
 
             ' add the parameters for the command object
             sqlCommand.Parameters.Add("@FolderId", SqlDbType.Int).Value = templateFolderId
@@ -62,10 +62,10 @@ Namespace Model.Providers.Database
         Public Overrides Sub Delete(templateFolderId As Integer)
 
             ' Create sql connection using the connection string of the provider
-            Dim sqlConnection As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
+            Dim sqlConnection As New Microsoft.Data.SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
 
             ' Create command
-            Dim sqlCommand As New SqlClient.SqlCommand("DocumentTemplateFolder_Delete", sqlConnection)
+            Dim sqlCommand As New Microsoft.Data.SqlClient.SqlCommand("DocumentTemplateFolder_Delete", sqlConnection)
 
             ' Calls DocumentTemplateFolder_Delete with the folder id. Nothing is returned, so
             ' deleting an id with no row gives no signal.
@@ -94,8 +94,8 @@ Namespace Model.Providers.Database
 
             ' Returns the stored procedure's RETURN value as the folder id. A procedure that ends
             ' without an explicit RETURN yields 0.
-            Dim sqlConnection As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
-            Dim sqlCommand As New SqlClient.SqlCommand("DocumentTemplateFolder_Save", sqlConnection)
+            Dim sqlConnection As New Microsoft.Data.SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
+            Dim sqlCommand As New Microsoft.Data.SqlClient.SqlCommand("DocumentTemplateFolder_Save", sqlConnection)
 
             Dim result As Integer = 0
 
@@ -146,8 +146,8 @@ Namespace Model.Providers.Database
 
             ' The RETURN value of DocumentTemplateFolder_CheckDependence is converted to Boolean.
             ' Zero means not in use and any other value means in use, so a return of 2 gives True.
-            Dim sqlConnection As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
-            Dim sqlCommand As New SqlClient.SqlCommand("DocumentTemplateFolder_CheckDependence", sqlConnection)
+            Dim sqlConnection As New Microsoft.Data.SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
+            Dim sqlCommand As New Microsoft.Data.SqlClient.SqlCommand("DocumentTemplateFolder_CheckDependence", sqlConnection)
 
             Try
 
@@ -186,8 +186,8 @@ Namespace Model.Providers.Database
 
             ' Returns True when the procedure's RETURN value is nonzero. Both enum arguments are
             ' sent as their underlying Integer.
-            Dim sqlConnection As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
-            Dim sqlCommand As New SqlClient.SqlCommand("TemplateFolder_CheckName", sqlConnection)
+            Dim sqlConnection As New Microsoft.Data.SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
+            Dim sqlCommand As New Microsoft.Data.SqlClient.SqlCommand("TemplateFolder_CheckName", sqlConnection)
 
             sqlCommand.Parameters.Add("@Id", System.Data.SqlDbType.Int).Value = templateFolderId
             sqlCommand.Parameters.Add("@parentId", System.Data.SqlDbType.Int).Value = parentId
@@ -272,7 +272,7 @@ Namespace Model.Providers.Database
             Private _FolderName As Integer
             Private _Description As Integer
 
-            Public Sub New(ByVal dataReader As SqlClient.SqlDataReader)
+            Public Sub New(ByVal dataReader As Microsoft.Data.SqlClient.SqlDataReader)
                 MyBase.New(dataReader)
             End Sub
             Protected Overrides Sub GetOrdinal()
@@ -321,11 +321,11 @@ Namespace Model.Providers.Database
         ''' <remarks>
         ''' The reader has to be close as soon as possible in the calling method
         ''' </remarks>
-        Private Function TemplateFolderLoadById_DR(id As Integer) As SqlClient.SqlDataReader
+        Private Function TemplateFolderLoadById_DR(id As Integer) As Microsoft.Data.SqlClient.SqlDataReader
             ' The reader owns the connection through CloseConnection. Disposing the reader is the
             ' only thing that closes it.
-            Dim sqlConnection As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
-            Dim sqlCommand As New SqlClient.SqlCommand("DocumentTemplateFolder_SelectById", sqlConnection)
+            Dim sqlConnection As New Microsoft.Data.SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
+            Dim sqlCommand As New Microsoft.Data.SqlClient.SqlCommand("DocumentTemplateFolder_SelectById", sqlConnection)
 
             sqlCommand.Parameters.Add("@Id", System.Data.SqlDbType.Int).Value = id
 

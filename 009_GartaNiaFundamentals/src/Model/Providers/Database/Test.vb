@@ -22,10 +22,10 @@ Namespace Model.Providers.Database
 
         Public Overrides Sub Delete(ByVal testId As Integer)
             ' Create sql connection using the connection string of the provider
-            Dim sqlConnection As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
+            Dim sqlConnection As New Microsoft.Data.SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
 
             ' Create command
-            Dim sqlCommand As New SqlClient.SqlCommand("AddressType_DeleteById", sqlConnection)
+            Dim sqlCommand As New Microsoft.Data.SqlClient.SqlCommand("AddressType_DeleteById", sqlConnection)
 
             Try
 
@@ -54,12 +54,12 @@ Namespace Model.Providers.Database
 
             ' Creating an empty connection first means the Finally always has an object to
             ' dispose, even if the constructor below throws.
-            Dim sqlConnection As New SqlClient.SqlConnection()
+            Dim sqlConnection As New Microsoft.Data.SqlClient.SqlConnection()
             Try
-                sqlConnection = New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
+                sqlConnection = New Microsoft.Data.SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
 
                 ' Create command
-                Dim sqlCommand As New SqlClient.SqlCommand("AddressType_Save", sqlConnection)
+                Dim sqlCommand As New Microsoft.Data.SqlClient.SqlCommand("AddressType_Save", sqlConnection)
 
                 With sqlCommand.Parameters
                     .Add("@AddressTypeId", SqlDbType.Int).Value = test.TestId
@@ -124,7 +124,7 @@ Namespace Model.Providers.Database
             Inherits Provider.StoredProcedureWrapperBase
             Private _TypeId, _Name As Integer
 
-            Public Sub New(ByVal dataReader As SqlClient.SqlDataReader)
+            Public Sub New(ByVal dataReader As Microsoft.Data.SqlClient.SqlDataReader)
                 MyBase.New(dataReader)
             End Sub
             Protected Overrides Sub GetOrdinal()
@@ -148,9 +148,9 @@ Namespace Model.Providers.Database
         ''' <summary>
         ''' The connection closes only when the returned reader is closed, through CloseConnection.
         ''' </summary>
-        Private Function TestLoadAll_DR() As SqlClient.SqlDataReader
-            Dim sqlConnection As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
-            Dim sqlCommand As New SqlClient.SqlCommand("AddressType_SelectAll", sqlConnection)
+        Private Function TestLoadAll_DR() As Microsoft.Data.SqlClient.SqlDataReader
+            Dim sqlConnection As New Microsoft.Data.SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
+            Dim sqlCommand As New Microsoft.Data.SqlClient.SqlCommand("AddressType_SelectAll", sqlConnection)
             sqlCommand.CommandType = CommandType.StoredProcedure
             sqlConnection.Open()
             Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
@@ -163,7 +163,7 @@ Namespace Model.Providers.Database
 
             Dim ObjectData As GartaNia.Fundamentals.Model.Test = Nothing
             ' new sql connection object using the connection string of the provider
-            Using sqlConnection As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
+            Using sqlConnection As New Microsoft.Data.SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
 
                 ' use the sql data reader to read the test from the data store
                 Using dataReader As TestLoadById = New TestLoadById(TestLoadById_DR(testId, sqlConnection))
@@ -191,7 +191,7 @@ Namespace Model.Providers.Database
             Inherits Provider.StoredProcedureWrapperBase
             Private _TypeId, _Name As Integer
 
-            Public Sub New(ByVal dataReader As SqlClient.SqlDataReader)
+            Public Sub New(ByVal dataReader As Microsoft.Data.SqlClient.SqlDataReader)
                 MyBase.New(dataReader)
             End Sub
             Protected Overrides Sub GetOrdinal()
@@ -214,8 +214,8 @@ Namespace Model.Providers.Database
         ''' Opens the given connection, so the connection must be closed on entry. Opening an
         ''' already open SqlConnection throws InvalidOperationException.
         ''' </summary>
-        Private Function TestLoadById_DR(ByVal testId As Integer, ByVal gartaNiaConnection As SqlClient.SqlConnection) As SqlClient.SqlDataReader
-            Dim sqlCommand As New SqlClient.SqlCommand("AddressType_SelectById", gartaNiaConnection)
+        Private Function TestLoadById_DR(ByVal testId As Integer, ByVal gartaNiaConnection As Microsoft.Data.SqlClient.SqlConnection) As Microsoft.Data.SqlClient.SqlDataReader
+            Dim sqlCommand As New Microsoft.Data.SqlClient.SqlCommand("AddressType_SelectById", gartaNiaConnection)
             sqlCommand.Parameters.Add("@AddressTypeId", System.Data.SqlDbType.Int).Value = testId
             sqlCommand.CommandType = System.Data.CommandType.StoredProcedure
             gartaNiaConnection.Open()

@@ -206,7 +206,7 @@ Namespace Model.Providers.Database
 
 #Region "GetDistributionArchiveLocations"
 
-        Public Overrides Function GetDistributionArchiveLocations(userIdListString As String) As GartaNiaDictionary(Of Integer, GartaNiaObjectList(Of File))
+        Public Overrides Function GetDistributionArchiveLocations(userIdListString As String) As GartaNiaDictionary(Of Integer, GartaNiaObjectList(Of GartaNia.Fundamentals.Model.File))
             Return Nothing
         End Function
 

@@ -169,7 +169,7 @@ Namespace Model.Providers.Database
                 cm.ExecuteNonQuery()
                 ' A NULL output value leaves the count at 0.
                 If Not cm.Parameters("@CountDeleted").Value Is DBNull.Value Then
-                    CountDeleted = Convert.ToInt32(cm.Parameters("@CountDeleted").Value)
+                    CountDeleted = System.Convert.ToInt32(cm.Parameters("@CountDeleted").Value)
                 End If
 
                 Return CountDeleted

@@ -34,7 +34,7 @@ Namespace Model.Providers.Database
         ''' nodeTypeList gives the type of position i of IdList. Any exception makes the method
         ''' return Nothing instead of a partial list.
         ''' </summary>
-        Public Overrides Function LoadLocationHistory(IdList As String, nodeTypeList As String) As GartaNiaObjectList(Of NodeBase)
+        Public Overrides Function LoadLocationHistory(IdList As String, nodeTypeList As String) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Nodes.NodeBase)
             Dim dataReader As LocationHistory = Nothing
 
             Try
@@ -46,7 +46,7 @@ Namespace Model.Providers.Database
                 Dim FileList As New StringBuilder
                 Dim FileFolderList As New StringBuilder
                 Dim histories As New GartaNiaObjectList(Of NodeBase)
-                Dim history As NodeBase
+                Dim history As GartaNia.Fundamentals.Model.Nodes.NodeBase
                 Dim nodeTypeId As Integer
 
 
@@ -89,7 +89,7 @@ Namespace Model.Providers.Database
                             CType(history, File).FileTypeId = dataReader.FileTypeId
                             CType(history, File).Status = dataReader.FileStatus
                         Case NodeType.FileFolder
-                            history = Nodes.FileFolder.Create(DatabaseProvider)
+                            history = GartaNia.Fundamentals.Model.Nodes.FileFolder.Create(DatabaseProvider)
                             CType(history, Nodes.FileFolder).FileId = dataReader.FileId
                             CType(history, Nodes.FileFolder).FolderType = dataReader.IsImageFolder
                             ' A file folder counts as having children if it holds either documents
@@ -261,16 +261,16 @@ Namespace Model.Providers.Database
                                                 Dim value As Long
                                                 ' Non-numeric values are left unchanged.
                                                 If Long.TryParse(attribute.Value, value) = True Then
-                                                    Dim valueNew As Setting.SettingDropDownItemNew = Setting.SettingDropDownItemNew.NotDefined
+                                                    Dim valueNew As GartaNia.Fundamentals.Model.Setting.SettingDropDownItemNew = GartaNia.Fundamentals.Model.Setting.SettingDropDownItemNew.NotDefined
                                                     ' Values outside the new numbering are mapped from
                                                     ' the old scheme. Once the type is known, an old
                                                     ' value that maps to UseSystemSetting is replaced by
                                                     ' that type's default.
-                                                    If Setting.Values.IsValueItemOfDropDownNew(value) = False Then
-                                                        valueNew = Setting.Values.SettingDropDownItemConvertOldToNew(value)
+                                                    If GartaNia.Fundamentals.Model.Setting.Values.IsValueItemOfDropDownNew(value) = False Then
+                                                        valueNew = GartaNia.Fundamentals.Model.Setting.Values.SettingDropDownItemConvertOldToNew(value)
                                                         If settingType <> 0 Then
-                                                            If valueNew = Setting.SettingDropDownItemNew.UseSystemSetting Then
-                                                                valueNew = Setting.DropDownValueNew.GetDefaultItemForDropDownListItem(DatabaseProvider, settingType)
+                                                            If valueNew = GartaNia.Fundamentals.Model.Setting.SettingDropDownItemNew.UseSystemSetting Then
+                                                                valueNew = GartaNia.Fundamentals.Model.Setting.DropDownValueNew.GetDefaultItemForDropDownListItem(DatabaseProvider, settingType)
                                                             End If
                                                         End If
                                                     Else
@@ -281,12 +281,12 @@ Namespace Model.Providers.Database
                                                     ' UseSystemSetting and NotDefined are kept as they
                                                     ' are, and a type with no list keeps its value.
                                                     If settingType <> 0 Then
-                                                        If valueNew <> Setting.SettingDropDownItemNew.UseSystemSetting Then
-                                                            If valueNew <> Setting.SettingDropDownItemNew.NotDefined Then
-                                                                Dim listItemList As List(Of Setting.SettingDropDownItemNew) = Setting.DropDownValueNew.GetDropDownListItems(settingType)
+                                                        If valueNew <> GartaNia.Fundamentals.Model.Setting.SettingDropDownItemNew.UseSystemSetting Then
+                                                            If valueNew <> GartaNia.Fundamentals.Model.Setting.SettingDropDownItemNew.NotDefined Then
+                                                                Dim listItemList As List(Of Setting.SettingDropDownItemNew) = GartaNia.Fundamentals.Model.Setting.DropDownValueNew.GetDropDownListItems(settingType)
                                                                 If Not listItemList Is Nothing Then
                                                                     If listItemList.Contains(valueNew) = False Then
-                                                                        valueNew = Setting.DropDownValueNew.GetDefaultItemForDropDownListItem(DatabaseProvider, settingType)
+                                                                        valueNew = GartaNia.Fundamentals.Model.Setting.DropDownValueNew.GetDefaultItemForDropDownListItem(DatabaseProvider, settingType)
                                                                     End If
                                                                 End If
                                                             End If

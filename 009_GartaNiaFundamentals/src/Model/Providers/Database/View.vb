@@ -161,7 +161,7 @@ Public Class View
       cm.CommandType = CommandType.StoredProcedure
       cn.Open()
       cm.ExecuteNonQuery()
-      result = Convert.ToInt32(cm.Parameters("@ReturnId").Value)
+      result = System.Convert.ToInt32(cm.Parameters("@ReturnId").Value)
     Finally
       cn.Close()
     End Try

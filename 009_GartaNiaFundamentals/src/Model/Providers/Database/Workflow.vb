@@ -429,15 +429,15 @@ Namespace Model.Providers.Database
         .Created = dr.Created
         .CreatedBy = dr.CreatedBy
         .CreatedBy_Name = dr.CreatedBy_Name
-        .CreatedBy_DisplayName = UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+        .CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
         .LastEdited = dr.LastEdited
         .LastEditedBy = dr.LastEditedBy
         .LastEditedBy_Name = dr.LastEditedBy_Name
-        .LastEditedBy_DisplayName = UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+        .LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
         .Published = dr.Published
         .PublishedBy = dr.PublishedBy
         .PublishedBy_Name = dr.PublishedBy_Name
-        .PublishedBy_DisplayName = UserInformation.LoadById(Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
+        .PublishedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
         .IsNewWorkflow = dr.IsNewWorkflow
         .UserNames = dr.UserNames
         .GroupNames = dr.GroupNames
@@ -474,15 +474,15 @@ Namespace Model.Providers.Database
         .Created = dr.Created
         .CreatedBy = dr.CreatedBy
         .CreatedBy_Name = dr.CreatedBy_Name
-        .CreatedBy_DisplayName = UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+        .CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
         .LastEdited = dr.LastEdited
         .LastEditedBy = dr.LastEditedBy
         .LastEditedBy_Name = dr.LastEditedBy_Name
-        .LastEditedBy_DisplayName = UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+        .LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
         .Published = dr.Published
         .PublishedBy = dr.PublishedBy
         .PublishedBy_Name = dr.PublishedBy_Name
-        .PublishedBy_DisplayName = UserInformation.LoadById(Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
+        .PublishedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
         .PublishedVersion = dr.PublishedVersion
         .UserNames = dr.UserNames
         .GroupNames = dr.GroupNames
@@ -509,15 +509,15 @@ Namespace Model.Providers.Database
         .Created = dr.Created
         .CreatedBy = dr.CreatedBy
         .CreatedBy_Name = dr.CreatedBy_Name
-        .CreatedBy_DisplayName = UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+        .CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
         .LastEdited = dr.LastEdited
         .LastEditedBy = dr.LastEditedBy
         .LastEditedBy_Name = dr.LastEditedBy_Name
-        .LastEditedBy_DisplayName = UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+        .LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
         .Published = dr.Published
         .PublishedBy = dr.PublishedBy
         .PublishedBy_Name = dr.PublishedBy_Name
-        .PublishedBy_DisplayName = UserInformation.LoadById(Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
+        .PublishedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
         .PublishedVersion = dr.PublishedVersion
         .UserNames = dr.UserNames
         .GroupNames = dr.GroupNames
@@ -544,16 +544,16 @@ Namespace Model.Providers.Database
         .Created = dr.Created
         .CreatedBy = dr.CreatedBy
         .CreatedBy_Name = dr.CreatedBy_Name
-        .CreatedBy_DisplayName = UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
+        .CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
         .LastEdited = dr.LastEdited
         .LastEditedBy = dr.LastEditedBy
         .LastEditedBy_Name = dr.LastEditedBy_Name
-        .LastEditedBy_DisplayName = UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
+        .LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
         .Published = dr.Published
         .PublishedBy = dr.PublishedBy
         .PublishedBy_Name = dr.PublishedBy_Name
         .IsNewWorkflow = dr.IsNewWorkflow
-        .PublishedBy_DisplayName = UserInformation.LoadById(Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
+        .PublishedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
       End With
     End Sub
 

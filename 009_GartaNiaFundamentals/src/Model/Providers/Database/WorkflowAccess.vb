@@ -86,7 +86,7 @@ Public Class WorkflowAccess
             End Using
 
             'IMPORTANT: Exception before Ticket invalidation
-            validatedWorkflowAccess = Workflow.WorkflowAccess.FromXmlString(Provider, xml)
+            validatedWorkflowAccess = GartaNia.Fundamentals.Model.Workflow.WorkflowAccess.FromXmlString(Provider, xml)
         Catch ex As Exception
             ' Connection error
             Log("Connection failed: " & ex.ToString)
@@ -169,7 +169,7 @@ Public Class WorkflowAccess
             ' If several rows come back, only the last one is kept. With no rows, Nothing is
             ' returned.
             Do While dr.Read()
-                myWorkflowAccess = Workflow.WorkflowAccess.Create(DatabaseProvider)
+                myWorkflowAccess = GartaNia.Fundamentals.Model.Workflow.WorkflowAccess.Create(DatabaseProvider)
                 FillProperties(myWorkflowAccess, dr)
             Loop
         Finally
@@ -191,7 +191,7 @@ Public Class WorkflowAccess
             ' If several rows come back, only the last one is kept. With no rows, Nothing is
             ' returned.
             Do While dr.Read()
-                myWorkflowAccess = Workflow.WorkflowAccess.Create(DatabaseProvider)
+                myWorkflowAccess = GartaNia.Fundamentals.Model.Workflow.WorkflowAccess.Create(DatabaseProvider)
                 FillProperties(myWorkflowAccess, dr)
             Loop
         Finally

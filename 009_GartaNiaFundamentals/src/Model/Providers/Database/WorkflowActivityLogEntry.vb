@@ -209,7 +209,7 @@ Namespace Model.Providers.Database
         ' One user lookup runs for every row while this reader and its connection are still open,
         ' so a large result holds the connection for the length of all those lookups. The
         ' starter's id is passed both as an integer and as its string form.
-        .WorkflowInstanceStartedByName = Users.UserInformation.LoadById(Provider, dr.WorkflowInstanceStartedBy, dr.WorkflowInstanceStartedBy.ToString).DisplayName
+        .WorkflowInstanceStartedByName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.WorkflowInstanceStartedBy, dr.WorkflowInstanceStartedBy.ToString).DisplayName
       End With
     End Sub
 

@@ -934,7 +934,7 @@ Namespace Model.Providers.Database
 				' MIN_DATE is only a starting value. The procedure is expected to overwrite it
 				' through the output direction.
 				With .Add("@ReturnStartedDate", SqlDbType.DateTime)
-					.Value = MIN_DATE
+					.Value = GartaNia.Fundamentals.General.MIN_DATE
 					.Direction = ParameterDirection.Output
 				End With
 			End With
@@ -970,7 +970,7 @@ Namespace Model.Providers.Database
 				' whether or not the run was terminated.
 				.Add("@IsTerminated", SqlDbType.Bit).Value = isTerminated
 				With .Add("@ReturnCompletedDate", SqlDbType.DateTime)
-					.Value = MIN_DATE
+					.Value = GartaNia.Fundamentals.General.MIN_DATE
 					.Direction = ParameterDirection.Output
 				End With
 			End With

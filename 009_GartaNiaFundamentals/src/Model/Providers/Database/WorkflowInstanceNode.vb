@@ -59,7 +59,7 @@ Public Class WorkflowInstanceNode
             .Initiated = dr.Initiated
             .InitiatedBy = dr.InitiatedBy
             .InitiatedBy_Name = dr.InitiatedBy_Name
-            .InitiatedBy_DisplayName = Users.UserInformation.LoadById(Provider, dr.InitiatedBy,
+            .InitiatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.InitiatedBy,
                                                                       dr.InitiatedBy_Name).DisplayName
             .WorkflowName = dr.WorkflowName
             .WorkflowDescription = dr.WorkflowDescription
@@ -139,7 +139,7 @@ Public Class WorkflowInstanceNode
         ' A value exactly equal to MIN_DATE or MAX_DATE is returned unchanged. A boundary left at
         ' its limit is therefore not shifted outside the range. With an offset of -5, 14:00
         ' becomes 19:00.
-        If (dateValue > General.MIN_DATE) AndAlso (dateValue < General.MAX_DATE) Then
+        If (dateValue > GartaNia.Fundamentals.General.MIN_DATE) AndAlso (dateValue < GartaNia.Fundamentals.General.MAX_DATE) Then
             'Convert single value to utc
             dateValue = dateValue.AddHours(-clientOffset)
         End If

@@ -45,8 +45,8 @@ Namespace Model.Providers.Nodes
     Public MustOverride Function LoadMixedObjectsMoveRootLevel(MRUType As MostRecentlyUsedId, numberOfRecords As Integer, loadMRUFiles As Boolean, loadDocuments As Boolean) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Nodes.NodeBase)
     Public MustOverride Function LoadMixedObjectsKeywordAttachRootLevel(numberOfRecords As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Nodes.NodeBase)
 
-    Public MustOverride Function SearchFileFolders(search As Search, recordIdString As String) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Nodes.NodeBase)
-    Public MustOverride Function SearchOuFolders(search As Search, recordIdString As String) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Nodes.NodeBase)
+    Public MustOverride Function SearchFileFolders(search As Model.Search, recordIdString As String) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Nodes.NodeBase)
+    Public MustOverride Function SearchOuFolders(search As Model.Search, recordIdString As String) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Nodes.NodeBase)
 
     ''' <summary>
     ''' Kept apart from MixedObjectsMove so a move can be tested first; the move also returns its

@@ -78,7 +78,7 @@ Namespace Model.Providers.Offline
             End If
         End Function
 
-        Public Overrides Sub ResetUniqueStatus(ByVal fileStatusPropertyId As GartaNia.Fundamentals.Model.FileStatusProperty)
+        Public Overrides Sub ResetUniqueStatus(ByVal fileStatusPropertyId As Enums.FileStatusProperty)
             If SharedOnlineProvider IsNot Nothing Then
                 SharedOnlineProvider.FileStatus.ResetUniqueStatus(fileStatusPropertyId)
                 ClearCashe()

@@ -41,7 +41,7 @@ Namespace Model.Providers.Offline
         ''' <param name="fileStatusPropertyId">The file status property id.</param>
         ''' <param name="fileStatusId">The file status id.</param>
         ''' <returns></returns>
-        Public Overrides Function InUseByOtherFileStatus(ByVal fileStatusPropertyId As GartaNia.Fundamentals.Model.FileStatusProperty, ByVal fileStatusId As Integer) As Boolean
+        Public Overrides Function InUseByOtherFileStatus(ByVal fileStatusPropertyId As Enums.FileStatusProperty, ByVal fileStatusId As Integer) As Boolean
             ' Usage by other statuses is known only online, so the cache is never consulted here.
             If SharedOnlineProvider IsNot Nothing Then
                 Return SharedOnlineProvider.FileStatusPropertyFileStatus.InUseByOtherFileStatus(fileStatusPropertyId, fileStatusId)
@@ -130,7 +130,7 @@ Namespace Model.Providers.Offline
         ''' </summary>
         ''' <param name="fileStatusPropertyId">The file status property id.</param>
         ''' <returns></returns>
-        Public Overrides Function LoadByFileStatusPropertyId(ByVal fileStatusPropertyId As GartaNia.Fundamentals.Model.FileStatusProperty) As GartaNiaObjectList(Of Model.FileStatusPropertyFileStatus)
+        Public Overrides Function LoadByFileStatusPropertyId(ByVal fileStatusPropertyId As Enums.FileStatusProperty) As GartaNiaObjectList(Of Model.FileStatusPropertyFileStatus)
             Dim fileStatusPropertyFileStatusList As GartaNiaObjectList(Of Model.FileStatusPropertyFileStatus) = LoadAll()
             If fileStatusPropertyFileStatusList IsNot Nothing Then
                 ' Removes from the end so that RemoveAt does not skip the entry after each

@@ -152,7 +152,7 @@ Namespace Model.Providers.WebService
         ''' Unset optional dates are sent as Date.MinValue, and table ids are sent as their Integer
         ''' values.
         ''' </summary>
-        Public Overrides Function GetDiscardingDate(selectedTableId As TableId, recordId As Integer, useParentStructure As Boolean, Optional optionalAutomaticDiscardingCodeId As Integer = -1, Optional optionalDate As Date = Nothing, Optional optionalParentTableId As TableId = TableId.All, Optional optionalParentRecordId As Integer = 0, Optional optionalFileStatusId As Integer = -1, Optional optionalDocumentDate As Date = Nothing) As Date
+        Public Overrides Function GetDiscardingDate(selectedTableId As TableId, recordId As Integer, useParentStructure As Boolean, Optional optionalAutomaticDiscardingCodeId As Integer = -1, Optional optionalDate As Date = Nothing, Optional optionalParentTableId As TableId = TableId.nil, Optional optionalParentRecordId As Integer = 0, Optional optionalFileStatusId As Integer = -1, Optional optionalDocumentDate As Date = Nothing) As Date
             Dim request As New Request()
             request.Parameters.Add("tableId", CInt(selectedTableId))
             request.Parameters.Add("recordId", recordId)

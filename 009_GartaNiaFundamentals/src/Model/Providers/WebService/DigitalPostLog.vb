@@ -21,7 +21,7 @@ Public Class DigitalPostLog
     ''' Returns the id the server sends back. A null reply gives 0, and reply text that is not
     ''' numeric makes CInt throw.
     ''' </summary>
-    Public Overrides Function Save(ByVal log As Log) As Integer
+    Public Overrides Function Save(ByVal log As Model.DigitalPost.Log) As Integer
 
         Dim request As Provider.Request = New Provider.Request
         request.Parameters.Add("log", log.ToXmlString)

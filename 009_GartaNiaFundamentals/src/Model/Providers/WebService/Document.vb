@@ -325,7 +325,7 @@ Namespace Model.Providers.WebService
                 Return Nothing
             Else
                 Dim content As String = ContentFromXmlString(response.ToString())
-                Dim imgBytes As Byte() = Convert.FromBase64String(content)
+                Dim imgBytes As Byte() = System.Convert.FromBase64String(content)
                 Return imgBytes
             End If
 
@@ -3072,7 +3072,7 @@ Namespace Model.Providers.WebService
                 ' creates another file, and this method never deletes one. Otherwise the reply
                 ' text is returned unchanged.
                 If WebServiceProvider.LoggedUserUsed Then
-                    Dim imgBytes As Byte() = Convert.FromBase64String(response.ToString)
+                    Dim imgBytes As Byte() = System.Convert.FromBase64String(response.ToString)
                     Dim pdfFilePath As String = IO.Path.Combine(homeDirectory, Guid.NewGuid.ToString() & ".pdf")
                     ' WriteAllBytes overwrites an existing file, but the GUID name makes a clash
                     ' practically impossible. The folder must exist, or DirectoryNotFoundException

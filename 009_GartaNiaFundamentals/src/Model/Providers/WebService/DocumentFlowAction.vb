@@ -51,7 +51,7 @@ Namespace Model.Providers.WebService
             ' Base64 grows the data by a third: 3 bytes become 4 characters, so a 300-byte icon
             ' becomes 400 characters.
             If responseIcon IsNot Nothing Then
-                request.Parameters.Add("responseIcon", Convert.ToBase64String(responseIcon))
+                request.Parameters.Add("responseIcon", System.Convert.ToBase64String(responseIcon))
             End If
             ' Enum values travel as integers, so renumbering DocumentFlowResponseType or
             ' DocumentFlowSignMethod members changes their meaning on the wire.

@@ -51,7 +51,7 @@ Namespace Model.Providers.WebService
           If Not emailAddressTypes Is Nothing Then
             If translateLabels Then
               For Each emailAddressType As Fundamentals.Model.AddressBook.EmailAddressType In emailAddressTypes
-                emailAddressType.Name = GetLabel(emailAddressType.Name, Me.Provider)
+                emailAddressType.Name = GartaNia.Fundamentals.Label.GetLabel(emailAddressType.Name, Me.Provider)
               Next
             End If
           End If

@@ -766,7 +766,7 @@ Public Class File
         End If
     End Function
 
-    Public Overrides Function GetPathToZIP(ByVal nodeID As Integer, ByVal nodeType As Enums.NodeType, Optional ByVal includeEmptyFolders As Boolean = False) As ZipNode
+    Public Overrides Function GetPathToZIP(ByVal nodeID As Integer, ByVal nodeType As Enums.NodeType, Optional ByVal includeEmptyFolders As Boolean = False) As Model.GeneralZIP.ZipNode
         Dim request As New Providers.WebService.Provider.Request()
         request.Parameters.Add("nodeID", nodeID)
         request.Parameters.Add("nodeType", nodeType)

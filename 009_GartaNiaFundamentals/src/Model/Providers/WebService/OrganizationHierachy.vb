@@ -260,7 +260,7 @@ Namespace Model.Providers.WebService
                 Return GartaNiaObjectList(Of HierachyItems.HierarchyItem).FromXmlString(Of HierachyItems.HierarchyItem)(Provider.OrganizationHierachy, response.ToString)
             End If
         End Function
-        Public Overrides Function LoadOrganizationRoot() As OrganizationalUnit
+        Public Overrides Function LoadOrganizationRoot() As GartaNia.Fundamentals.Model.HierachyItems.Organization.OrganizationalUnit
             Dim request As New Provider.Request
             Dim response As Provider.Response = WebServiceProvider.Execute(Job.GetOrganizationRoot, request)
             If response.ServerReturnedNull Then

@@ -33,7 +33,7 @@ Namespace Model.Providers.WebService
           If Not phoneTypes Is Nothing Then
             If translateLabels Then
               For Each phoneType As Fundamentals.Model.AddressBook.PhoneType In phoneTypes
-                phoneType.Name = GetLabel(phoneType.Name, Me.Provider)
+                phoneType.Name = GartaNia.Fundamentals.Label.GetLabel(phoneType.Name, Me.Provider)
               Next
             End If
           End If

@@ -342,7 +342,7 @@ Namespace Model.Providers.WebService
 
             Dim buffer As Byte()
             Try
-                buffer = Convert.FromBase64String(s)
+                buffer = System.Convert.FromBase64String(s)
             Catch ex As FormatException
                 Return False
             Catch ex As ArgumentNullException
@@ -351,7 +351,7 @@ Namespace Model.Providers.WebService
 
             ' The round-trip compare rejects text that decodes but is not in canonical form, such
             ' as text with whitespace, which FromBase64String ignores.
-            Return Convert.ToBase64String(buffer).Equals(s)
+            Return System.Convert.ToBase64String(buffer).Equals(s)
         End Function
 
         ''' <summary>

@@ -224,7 +224,7 @@ Namespace Model.Providers.WebService
                         Try
                             ' A payload that fails to decode or decompress is left unchanged and
                             ' no error is reported.
-                            responseString = CompressWrapper.ByteArrayToString(CompressWrapper.DeCompressBytes(Convert.FromBase64String(responseString), 1))
+                            responseString = CompressWrapper.ByteArrayToString(CompressWrapper.DeCompressBytes(System.Convert.FromBase64String(responseString), 1))
                         Catch ex As Exception
                         End Try
                     End If

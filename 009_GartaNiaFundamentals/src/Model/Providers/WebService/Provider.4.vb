@@ -403,7 +403,7 @@ Namespace Model.Providers.WebService
             Return 0
         End Function
 
-        Private Function ExtractServerInfo(ByRef response As String) As Fundamentals.Model.ServerInfo
+        Private Function ExtractServerInfo(ByRef response As String) As ServerInfo
             If response Is Nothing OrElse response.Length = 0 Then
                 Return Nothing
             End If
@@ -446,7 +446,7 @@ Namespace Model.Providers.WebService
 
                         ' Only the first child is used. If it is a declaration or comment rather
                         ' than an element, TryCast passes Nothing on.
-                        Return Fundamentals.Model.ServerInfo.FromXml(TryCast(xmlDoc.ChildNodes.Item(0), System.Xml.XmlElement))
+                        Return ServerInfo.FromXml(TryCast(xmlDoc.ChildNodes.Item(0), System.Xml.XmlElement))
                     Catch ex2 As Exception
                         Return Nothing
                     End Try
@@ -467,7 +467,7 @@ Namespace Model.Providers.WebService
                         Dim xmlElement = TryCast(xmlNode, System.Xml.XmlElement)
 
                         If xmlElement IsNot Nothing Then
-                            Dim result As Fundamentals.Model.ServerInfo = Fundamentals.Model.ServerInfo.FromXml(xmlElement)
+                            Dim result As ServerInfo = ServerInfo.FromXml(xmlElement)
 
                             'Entfernt die serverinforesult aus dem response
                             xmlDoc.RemoveChild(xmlElement)
@@ -491,7 +491,7 @@ Namespace Model.Providers.WebService
                                 Dim xmlElement = TryCast(xmlChildNode, System.Xml.XmlElement)
 
                                 If xmlElement IsNot Nothing Then
-                                    Dim result As Fundamentals.Model.ServerInfo = Fundamentals.Model.ServerInfo.FromXml(xmlElement)
+                                    Dim result As ServerInfo = ServerInfo.FromXml(xmlElement)
 
                                     xmlNode.RemoveChild(xmlElement)
                                     ' The response is replaced only when server info was found. It

@@ -30,18 +30,18 @@ Namespace Model.Providers.WebService
 		Private _ComposePdfOutputTab As ComposePdfOutputTab
 		Private _ZipNode As GeneralZIP.ZipNode
 
-		Private _Envelope As Signing.Envelope
-		Private _EnvelopeDocument As Signing.EnvelopeDocument
-		Private _Signer As Signing.Signer
-		Private _SignerRoleType As Signing.SignerRoleType
-		Private _SignerRole As Signing.SignerRole
-		Private _SigningMessage As Signing.SigningMessage
+		Private _Envelope As GartaNia.Fundamentals.Model.Signing.Envelope
+		Private _EnvelopeDocument As GartaNia.Fundamentals.Model.Signing.EnvelopeDocument
+		Private _Signer As GartaNia.Fundamentals.Model.Signing.Signer
+		Private _SignerRoleType As GartaNia.Fundamentals.Model.Signing.SignerRoleType
+		Private _SignerRole As GartaNia.Fundamentals.Model.Signing.SignerRole
+		Private _SigningMessage As GartaNia.Fundamentals.Model.Signing.SigningMessage
 
-		Private _APIApplication As API.APIApplication
-		Private _APIUser As API.APIUser
+		Private _APIApplication As GartaNia.Fundamentals.Model.API.APIApplication
+		Private _APIUser As GartaNia.Fundamentals.Model.API.APIUser
 
-		Private _WebHook As WebHook.WebHook
-		Private _WebHookEvent As WebHook.WebHookEvent
+		Private _WebHook As GartaNia.Fundamentals.Model.WebHook.WebHook
+		Private _WebHookEvent As GartaNia.Fundamentals.Model.WebHook.WebHookEvent
 		Private _PublishedToOneDriveItem As Webservice.OneDrive.PublishedToOneDriveItem
 
 #Region "Properties from base"

@@ -133,10 +133,10 @@ Namespace Model.Providers.Webservice
 
 				' Any id that is not a valid integer makes Convert.ToInt32 throw, and the
 				' exception is not caught here.
-				Dim integerIds() As Integer = contactIds.Select(Function(s) Convert.ToInt32(s)).ToArray
+				Dim integerIds() As Integer = contactIds.Select(Function(s) System.Convert.ToInt32(s)).ToArray
 				' FromBinary keeps the DateTimeKind that the server encoded, so the returned date
 				' keeps its UTC marking.
-				currentDateUtc = DateTime.FromBinary(Convert.ToInt64(ids(1)))
+				currentDateUtc = DateTime.FromBinary(System.Convert.ToInt64(ids(1)))
 				Return integerIds
 			End If
         End Function
@@ -167,7 +167,7 @@ Namespace Model.Providers.Webservice
                 Try
                     Dim idsString() As String = resp.ToString.Split(",".ToCharArray, StringSplitOptions.RemoveEmptyEntries)
                     ' convert
-                    ids = idsString.Select(Function(s) Convert.ToInt32(s)).ToArray()
+                    ids = idsString.Select(Function(s) System.Convert.ToInt32(s)).ToArray()
                 Catch ex As Exception
                 End Try
             End If

@@ -35,7 +35,7 @@ Public Class Role
         ' LoadFunctionsInRole to fetch it later.
         request.Parameters.Add("loadFunctions", loadFunctions)
 
-        Dim response As Provider.Response = WebServiceProvider.Execute(WebServiceFunction.Role_LoadByRoleId, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Role_LoadByRoleId, request)
 
         ' This null check must come before ToXmlElement, so a null reply is never parsed.
         If response.ServerReturnedNull Then
@@ -54,7 +54,7 @@ Public Class Role
         Dim request As New Provider.Request
         request.Parameters.Add("role", role.ToXmlString)
 
-        Dim response As Provider.Response = WebServiceProvider.Execute(WebServiceFunction.Role_Save, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Role_Save, request)
         ' The reply text is converted with CInt. Text that is not numeric throws
         ' InvalidCastException, and a fractional value is rounded rather than truncated.
         Return CInt(response.ToString())
@@ -68,7 +68,7 @@ Public Class Role
         Dim request As New Provider.Request
         request.Parameters.Add("roleId", roleId.ToString)
 
-        WebServiceProvider.Execute(WebServiceFunction.Role_Delete, request)
+        WebServiceProvider.Execute(Enums.Job.Role_Delete, request)
     End Sub
 
     ''' <summary>
@@ -80,7 +80,7 @@ Public Class Role
     Public Overrides Function LoadAllOrganizationalRoles() As GartaNiaObjectList(Of Fundamentals.Model.Permission.OrganizationalRole)
         Dim request As New Provider.Request
 
-        Dim response As Provider.Response = WebServiceProvider.Execute(WebServiceFunction.Role_LoadAllOrganizationalRoles, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Role_LoadAllOrganizationalRoles, request)
         If response.ServerReturnedNull Then
             Return Nothing
         End If
@@ -107,7 +107,7 @@ Public Class Role
     Public Overrides Function LoadAllAllowedOrganizationalRoles() As GartaNiaObjectList(Of Fundamentals.Model.Permission.OrganizationalRole)
         Dim request As New Provider.Request
 
-        Dim response As Provider.Response = WebServiceProvider.Execute(WebServiceFunction.Role_LoadAllAllowedOrganizationalRoles, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Role_LoadAllAllowedOrganizationalRoles, request)
         If response.ServerReturnedNull Then
             Return Nothing
         End If
@@ -123,7 +123,7 @@ Public Class Role
     Public Overrides Function LoadAllAdministrativeRoles() As GartaNiaObjectList(Of Fundamentals.Model.Permission.AdministrativeRole)
         Dim request As New Provider.Request
 
-        Dim response As Provider.Response = WebServiceProvider.Execute(WebServiceFunction.Role_LoadAllAdministrativeRoles, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Role_LoadAllAdministrativeRoles, request)
         If response.ServerReturnedNull Then
             Return Nothing
         End If
@@ -140,7 +140,7 @@ Public Class Role
     Public Overrides Function LoadAllTemplateRoles() As GartaNiaObjectList(Of Fundamentals.Model.Permission.TemplateRole)
         Dim request As New Provider.Request
 
-        Dim response As Provider.Response = WebServiceProvider.Execute(WebServiceFunction.Role_LoadAllTemplateRoles, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Role_LoadAllTemplateRoles, request)
         If response.ServerReturnedNull Then
             Return Nothing
         End If
@@ -155,7 +155,7 @@ Public Class Role
     Public Overrides Function LoadAllABRoles() As GartaNiaObjectList(Of Fundamentals.Model.Permission.ABRole)
         Dim request As New Provider.Request
 
-        Dim response As Provider.Response = WebServiceProvider.Execute(WebServiceFunction.Role_LoadAllABRoles, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Role_LoadAllABRoles, request)
         If response.ServerReturnedNull Then
             Return Nothing
         End If
@@ -172,7 +172,7 @@ Public Class Role
     Public Overrides Function LoadAllCustomSendToRoles() As GartaNiaObjectList(Of Fundamentals.Model.Permission.CustomSendToRole)
         Dim request As New Provider.Request
 
-        Dim response As Provider.Response = WebServiceProvider.Execute(WebServiceFunction.Role_LoadAllCustomSendToRoles, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Role_LoadAllCustomSendToRoles, request)
         If response.ServerReturnedNull Then
             Return Nothing
         End If
@@ -188,7 +188,7 @@ Public Class Role
     Public Overrides Function LoadAllProjectTypeRoles() As GartaNiaObjectList(Of Fundamentals.Model.Permission.ProjectTypeRole)
         Dim request As New Provider.Request
 
-        Dim response As Provider.Response = WebServiceProvider.Execute(WebServiceFunction.Role_LoadAllProjectTypeRoles, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Role_LoadAllProjectTypeRoles, request)
         If response.ServerReturnedNull Then
             Return Nothing
         End If
@@ -204,7 +204,7 @@ Public Class Role
     Public Overrides Function LoadAllDocumentTypeRoles() As GartaNiaObjectList(Of Fundamentals.Model.Permission.DocumentTypeRole)
         Dim request As New Provider.Request
 
-        Dim response As Provider.Response = WebServiceProvider.Execute(WebServiceFunction.Role_LoadAllDocumentTypeRoles, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Role_LoadAllDocumentTypeRoles, request)
         If response.ServerReturnedNull Then
             Return Nothing
         End If
@@ -220,7 +220,7 @@ Public Class Role
     Public Overrides Function LoadAllDocumentFlowTypeRoles() As GartaNiaObjectList(Of Fundamentals.Model.Permission.DocumentFlowTypeRole)
         Dim request As New Provider.Request
 
-        Dim response As Provider.Response = WebServiceProvider.Execute(WebServiceFunction.Role_LoadAllDocumentFlowTypeRoles, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Role_LoadAllDocumentFlowTypeRoles, request)
         If response.ServerReturnedNull Then
             Return Nothing
         End If
@@ -236,7 +236,7 @@ Public Class Role
     Public Overrides Function LoadAllSavedSearchRoles() As GartaNiaObjectList(Of Fundamentals.Model.Permission.SavedSearchRole)
         Dim request As New Provider.Request
 
-        Dim response As Provider.Response = WebServiceProvider.Execute(WebServiceFunction.Role_LoadAllSavedSearchRoles, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Role_LoadAllSavedSearchRoles, request)
         If response.ServerReturnedNull Then
             Return Nothing
         End If
@@ -252,7 +252,7 @@ Public Class Role
     Public Overrides Function LoadAllSearchResultViewRoles() As GartaNiaObjectList(Of Fundamentals.Model.Permission.SearchResultViewRole)
         Dim request As New Provider.Request
 
-        Dim response As Provider.Response = WebServiceProvider.Execute(WebServiceFunction.Role_LoadAllSearchResultViewRoles, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Role_LoadAllSearchResultViewRoles, request)
         If response.ServerReturnedNull Then
             Return Nothing
         End If
@@ -268,7 +268,7 @@ Public Class Role
     Public Overrides Function LoadAllWorkflowRoles() As GartaNiaObjectList(Of Fundamentals.Model.Permission.WorkflowRole)
         Dim request As New Provider.Request
 
-        Dim response As Provider.Response = WebServiceProvider.Execute(WebServiceFunction.Role_LoadAllWorkflowRoles, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Role_LoadAllWorkflowRoles, request)
         If response.ServerReturnedNull Then
             Return Nothing
         End If
@@ -284,7 +284,7 @@ Public Class Role
     Public Overrides Function LoadAllFavouriteTabRoles() As GartaNiaObjectList(Of Fundamentals.Model.Permission.FavouriteTabRole)
         Dim request As New Provider.Request
 
-        Dim response As Provider.Response = WebServiceProvider.Execute(WebServiceFunction.Role_LoadAllFavouriteTabRoles, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Role_LoadAllFavouriteTabRoles, request)
         If response.ServerReturnedNull Then
             Return Nothing
         End If
@@ -300,7 +300,7 @@ Public Class Role
     Public Overrides Function LoadAllReportRoles() As GartaNiaObjectList(Of Fundamentals.Model.Permission.ReportRole)
         Dim request As New Provider.Request
 
-        Dim response As Provider.Response = WebServiceProvider.Execute(WebServiceFunction.Role_LoadAllReportRoles, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Role_LoadAllReportRoles, request)
         If response.ServerReturnedNull Then
             Return Nothing
         End If
@@ -317,7 +317,7 @@ Public Class Role
     Public Overrides Function LoadAllFavouriteTabViewRoles() As GartaNiaObjectList(Of FavouriteTabViewRole)
         Dim request As New Provider.Request
 
-        Dim response As Provider.Response = WebServiceProvider.Execute(WebServiceFunction.Role_LoadAllFavouriteTabViewRoles, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Role_LoadAllFavouriteTabViewRoles, request)
         If response.ServerReturnedNull Then
             Return Nothing
         End If
@@ -334,7 +334,7 @@ Public Class Role
     Public Overrides Function LoadAllExternalPublishSiteRoles() As GartaNiaObjectList(Of ExternalPublishSiteRole)
         Dim request As New Provider.Request
 
-        Dim response As Provider.Response = WebServiceProvider.Execute(WebServiceFunction.Role_LoadAllExternalPublishSiteRoles, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Role_LoadAllExternalPublishSiteRoles, request)
         If response.ServerReturnedNull Then
             Return Nothing
         End If
@@ -351,7 +351,7 @@ Public Class Role
     Public Overrides Function LoadAllNoteProfileRoles() As GartaNiaObjectList(Of NoteProfileRole)
         Dim request As New Provider.Request
 
-        Dim response As Provider.Response = WebServiceProvider.Execute(WebServiceFunction.Role_LoadAllNoteProfileRoles, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Role_LoadAllNoteProfileRoles, request)
         If response.ServerReturnedNull Then
             Return Nothing
         End If
@@ -368,7 +368,7 @@ Public Class Role
     Public Overrides Function LoadAllAutomaticFileCreationRoles() As GartaNiaObjectList(Of AutomaticFileCreationRole)
         Dim request As New Provider.Request
 
-        Dim response As Provider.Response = WebServiceProvider.Execute(WebServiceFunction.Role_LoadAllAutomaticFileCreationRoles, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Role_LoadAllAutomaticFileCreationRoles, request)
         If response.ServerReturnedNull Then
             Return Nothing
         End If
@@ -384,7 +384,7 @@ Public Class Role
     Public Overrides Function LoadAllExplorerViewRoles() As GartaNiaObjectList(Of ExplorerViewRole)
         Dim request As New Provider.Request
 
-        Dim response As Provider.Response = WebServiceProvider.Execute(WebServiceFunction.Role_LoadAllExplorerViewRoles, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Role_LoadAllExplorerViewRoles, request)
         If response.ServerReturnedNull Then
             Return Nothing
         End If
@@ -401,7 +401,7 @@ Public Class Role
     Public Overrides Function LoadAllSharedLMLRoles() As GartaNiaObjectList(Of SharedLMLRole)
         Dim request As New Provider.Request
 
-        Dim response As Provider.Response = WebServiceProvider.Execute(WebServiceFunction.Role_LoadAllSharedLMLRoles, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Role_LoadAllSharedLMLRoles, request)
         If response.ServerReturnedNull Then
             Return Nothing
         End If
@@ -424,7 +424,7 @@ Public Class Role
         request.Parameters.Add("roleId", roleId)
         request.Parameters.Add("type", CInt(type))
 
-        Dim response As Provider.Response = WebServiceProvider.Execute(WebServiceFunction.Role_LoadFunctionsInRole, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Role_LoadFunctionsInRole, request)
         ' Nothing means the server returned null. A role with no functions comes back as an empty
         ' list instead.
         If response.ServerReturnedNull Then
@@ -446,7 +446,7 @@ Public Class Role
         request.Parameters.Add("functionId", functionId.ToString)
         request.Parameters.Add("roleId", roleId.ToString)
 
-        WebServiceProvider.Execute(WebServiceFunction.Role_SaveFunction, request)
+        WebServiceProvider.Execute(Enums.Job.Role_SaveFunction, request)
     End Sub
 
     ''' <summary>
@@ -458,7 +458,7 @@ Public Class Role
         request.Parameters.Add("functionId", functionId.ToString)
         request.Parameters.Add("roleId", roleId.ToString)
 
-        WebServiceProvider.Execute(WebServiceFunction.Role_RemoveFunction, request)
+        WebServiceProvider.Execute(Enums.Job.Role_RemoveFunction, request)
     End Sub
 
     ''' <summary>
@@ -469,7 +469,7 @@ Public Class Role
         Dim request As New Provider.Request
         request.Parameters.Add("roleId", roleId.ToString)
 
-        Dim response As Provider.Response = WebServiceProvider.Execute(WebServiceFunction.Role_CheckDependence, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Role_CheckDependence, request)
 
         ' CBool accepts "True"/"False" and numeric text, where "0" becomes False and any other
         ' number becomes True. Any other text throws InvalidCastException.
@@ -483,7 +483,7 @@ Public Class Role
         Dim request As New Provider.Request
         request.Parameters.Add("searchQuery", searchQuery.ToXmlString)
 
-        Dim response As Provider.Response = WebServiceProvider.Execute(WebServiceFunction.Role_LoadRolesForItem, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Role_LoadRolesForItem, request)
         If response.ServerReturnedNull Then
             Return Nothing
         End If
@@ -501,7 +501,7 @@ Public Class Role
         request.Parameters.Add("roleId", roleId.ToString)
         request.Parameters.Add("name", name)
 
-        Dim response As Provider.Response = WebServiceProvider.Execute(WebServiceFunction.Role_CheckName, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Role_CheckName, request)
 
         ' CBool converts the reply the same way as in CheckDependence, with the same rules for
         ' what text is accepted.
@@ -511,7 +511,7 @@ Public Class Role
     Public Overrides Function LoadAllFavouriteRoles() As GartaNiaObjectList(Of Fundamentals.Model.Permission.FavouriteRole)
         Dim request As New Provider.Request
 
-        Dim response As Provider.Response = WebServiceProvider.Execute(WebServiceFunction.Role_LoadAllFavouriteRoles, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Role_LoadAllFavouriteRoles, request)
         If response.ServerReturnedNull Then
             Return Nothing
         End If
@@ -528,7 +528,7 @@ Public Class Role
     Public Overrides Function LoadAllSubjectRoles() As GartaNiaObjectList(Of SubjectRole)
         Dim request As New Provider.Request
 
-        Dim response As Provider.Response = WebServiceProvider.Execute(WebServiceFunction.Role_LoadAllSubjectRoles, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Role_LoadAllSubjectRoles, request)
         If response.ServerReturnedNull Then
             Return Nothing
         End If
@@ -545,7 +545,7 @@ Public Class Role
     Public Overrides Function LoadAllAccountRoles() As GartaNiaObjectList(Of AccountRole)
         Dim request As New Provider.Request
 
-        Dim response As Provider.Response = WebServiceProvider.Execute(WebServiceFunction.Role_LoadAllAccountRoles, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Role_LoadAllAccountRoles, request)
         If response.ServerReturnedNull Then
             Return Nothing
         End If
@@ -562,7 +562,7 @@ Public Class Role
     Public Overrides Function LoadAllOrganizationalRoleRoles() As GartaNiaObjectList(Of Fundamentals.Model.Permission.OrganizationalRoleRole)
         Dim request As New Provider.Request
 
-        Dim response As Provider.Response = WebServiceProvider.Execute(WebServiceFunction.Role_LoadAllOrganizationalRoleRoles, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Role_LoadAllOrganizationalRoleRoles, request)
         If response.ServerReturnedNull Then
             Return Nothing
         End If
@@ -583,7 +583,7 @@ Public Class Role
     Public Overrides Function LoadAll() As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Permission.Role)
         Dim request As New Provider.Request
 
-        Dim response As Provider.Response = WebServiceProvider.Execute(WebServiceFunction.Role_LoadAll, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Role_LoadAll, request)
         If response.ServerReturnedNull Then
             Return Nothing
         End If
@@ -596,7 +596,7 @@ Public Class Role
     Public Overrides Function LoadAllAgendaRoles() As GartaNiaObjectList(Of AgendaRole)
         Dim request As New Provider.Request
 
-        Dim response As Provider.Response = WebServiceProvider.Execute(WebServiceFunction.Role_LoadAllAgendaRoles, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Role_LoadAllAgendaRoles, request)
         If response.ServerReturnedNull Then
             Return Nothing
         End If
@@ -621,7 +621,7 @@ Public Class Role
         request.Parameters.Add("committeeId", commiteeId)
         request.Parameters.Add("userId", userId)
 
-        Dim response As Provider.Response = WebServiceProvider.Execute(WebServiceFunction.Role_LoadAllowedAgendaRoles, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Role_LoadAllowedAgendaRoles, request)
         If response.ServerReturnedNull Then
             Return Nothing
         End If
@@ -640,7 +640,7 @@ Public Class Role
     Public Overrides Function LoadAllDocumentBoxSenderSystemRoles() As GartaNiaObjectList(Of Fundamentals.Model.Permission.DocumentBoxSenderSystemRole)
         Dim request As New Provider.Request
 
-        Dim response As Provider.Response = WebServiceProvider.Execute(WebServiceFunction.Role_LoadAllDocumentBoxSenderSystemRoles, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Role_LoadAllDocumentBoxSenderSystemRoles, request)
         If response.ServerReturnedNull Then
             Return Nothing
         End If
@@ -656,7 +656,7 @@ Public Class Role
     Public Overrides Function LoadAllDigitalPostSenderSystemRoles() As GartaNiaObjectList(Of Fundamentals.Model.Permission.DigitalPostSenderSystemRole)
         Dim request As New Provider.Request
 
-        Dim response As Provider.Response = WebServiceProvider.Execute(WebServiceFunction.Role_LoadAllDigitalPostSenderSystemRoles, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Role_LoadAllDigitalPostSenderSystemRoles, request)
         If response.ServerReturnedNull Then
             Return Nothing
         End If
@@ -673,7 +673,7 @@ Public Class Role
     Public Overrides Function LoadAllDigitalPostReceiverSystemRoles() As GartaNiaObjectList(Of Fundamentals.Model.Permission.DigitalPostReceiverSystemRole)
         Dim request As New Provider.Request
 
-        Dim response As Provider.Response = WebServiceProvider.Execute(WebServiceFunction.Role_LoadAllDigitalPostReceiverSystemRoles, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Role_LoadAllDigitalPostReceiverSystemRoles, request)
         If response.ServerReturnedNull Then
             Return Nothing
         End If
@@ -690,7 +690,7 @@ Public Class Role
     Public Overrides Function LoadAllMailListNotificationAtArrivalRoles() As GartaNiaObjectList(Of Fundamentals.Model.Permission.MailListNotificationAtArrivalRole)
         Dim request As New Provider.Request
 
-        Dim response As Provider.Response = WebServiceProvider.Execute(WebServiceFunction.Role_LoadAllMailListNotificationAtArrivalRoles, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Role_LoadAllMailListNotificationAtArrivalRoles, request)
         If response.ServerReturnedNull Then
             Return Nothing
         End If
@@ -707,7 +707,7 @@ Public Class Role
     Public Overrides Function LoadAllMailingListRoles() As GartaNiaObjectList(Of Fundamentals.Model.Permission.MailingListRole)
         Dim request As New Provider.Request
 
-        Dim response As Provider.Response = WebServiceProvider.Execute(WebServiceFunction.Role_LoadAllMailingListRoles, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Role_LoadAllMailingListRoles, request)
         If response.ServerReturnedNull Then
             Return Nothing
         End If
@@ -723,7 +723,7 @@ Public Class Role
     Public Overrides Function LoadAllMailingListDistributeRoles() As GartaNiaObjectList(Of Fundamentals.Model.Permission.MailingListDistributeRole)
         Dim request As New Provider.Request
 
-        Dim response As Provider.Response = WebServiceProvider.Execute(WebServiceFunction.Role_LoadAllMailingListDistributeRoles, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Role_LoadAllMailingListDistributeRoles, request)
         If response.ServerReturnedNull Then
             Return Nothing
         End If
@@ -744,7 +744,7 @@ Public Class Role
     Public Overrides Function LoadAllMetaformFieldRoles() As GartaNiaObjectList(Of MetaformFieldRole)
         Dim request As New Provider.Request
 
-        Dim response As Provider.Response = WebServiceProvider.Execute(WebServiceFunction.Role_LoadAllMetaformFieldRoles, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Role_LoadAllMetaformFieldRoles, request)
         If response.ServerReturnedNull Then
             Return Nothing
         End If

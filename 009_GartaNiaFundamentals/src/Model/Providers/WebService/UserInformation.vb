@@ -29,7 +29,7 @@ Public Class UserInformation
     ''' </summary>
     Public Overrides Function LoadUserId() As Integer
         Dim Request = New Provider.Request
-        Dim Response = WebServiceProvider.Execute(JobWebService.UserInformationLoadUserId, Request)
+        Dim Response = WebServiceProvider.Execute(Enums.Job.UserInformationLoadUserId, Request)
 
         If (Response.ServerReturnedNull) Then
             Return Nothing
@@ -46,7 +46,7 @@ Public Class UserInformation
     Public Overrides Function LoadById(UserId As Integer) As Fundamentals.Model.Users.UserInformation
         Dim Request = New Provider.Request
         Request.Parameters.Add("userId", UserId)
-        Dim Response = WebServiceProvider.Execute(JobWebService.UserInformationLoadById, Request)
+        Dim Response = WebServiceProvider.Execute(Enums.Job.UserInformationLoadById, Request)
 
         If (Response.ServerReturnedNull) Then
             Return Nothing

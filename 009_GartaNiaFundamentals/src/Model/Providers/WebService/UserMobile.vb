@@ -41,12 +41,12 @@ Public Class UserMobile
     Public Overrides Sub Expire(userMobileId As Integer)
         Dim Request = New Provider.Request
         Request.Parameters.Add("userMobileId", userMobileId)
-        WebServiceProvider.Execute(JobWebService.UserMobileExpire, Request)
+        WebServiceProvider.Execute(Enums.Job.UserMobileExpire, Request)
     End Sub
 
     Public Overrides Function LoadAll() As GartaNiaObjectList(Of Fundamentals.Model.Users.UserMobile)
         Dim Request = New Provider.Request
-        Dim Response = WebServiceProvider.Execute(JobWebService.UserMobileLoadAll, Request)
+        Dim Response = WebServiceProvider.Execute(Enums.Job.UserMobileLoadAll, Request)
 
         If (Response.ServerReturnedNull) Then
             Return Nothing
@@ -61,7 +61,7 @@ Public Class UserMobile
     ''' </summary>
     Public Overrides Function GetCurrentConnectionCount() As Integer
         Dim Request = New Provider.Request
-        Dim Response = WebServiceProvider.Execute(JobWebService.UserMobileGetCurrentConnectionCount, Request)
+        Dim Response = WebServiceProvider.Execute(Enums.Job.UserMobileGetCurrentConnectionCount, Request)
 
         If (Response.ServerReturnedNull) Then
             Return Nothing
@@ -78,7 +78,7 @@ Public Class UserMobile
         Dim Request = New Provider.Request
         Request.Parameters.Add("userMobileId", userMobileId)
         Request.Parameters.Add("playerId", playerId)
-        WebServiceProvider.Execute(JobWebService.UserMobileSavePlayerId, Request)
+        WebServiceProvider.Execute(Enums.Job.UserMobileSavePlayerId, Request)
     End Sub
 
     ''' <summary>
@@ -86,7 +86,7 @@ Public Class UserMobile
     ''' </summary>
     Public Overrides Sub DeleteOldMobileDevices()
         Dim Request = New Provider.Request
-        WebServiceProvider.Execute(JobWebService.DeleteOldMobileDevices, Request)
+        WebServiceProvider.Execute(Enums.Job.DeleteOldMobileDevices, Request)
     End Sub
 
 End Class

@@ -24,7 +24,7 @@ Public NotInheritable Class UserToken
     ''' </summary>
     Public Overrides Function GetUserId() As Integer
         Dim Request = New Provider.Request
-        Dim Response = WebServiceProvider.Execute(JobWebService.UserTokenGetUserId, Request)
+        Dim Response = WebServiceProvider.Execute(Enums.Job.UserTokenGetUserId, Request)
 
         If (Response.ServerReturnedNull) Then
             Return Nothing

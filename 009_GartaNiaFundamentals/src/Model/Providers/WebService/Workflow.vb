@@ -108,7 +108,7 @@ Namespace Model.Providers.Webservice
             request.Parameters.Add("workflowId", workflowId)
             request.Parameters.Add("tableId", tableId)
             Dim temp = WebServiceProvider.Execute(Job.WorkflowLoadRelatedObjectTypeIds, request).ToString().Split(",".ToCharArray(), StringSplitOptions.RemoveEmptyEntries)
-            Return temp.Select(Function(s) Convert.ToInt32(s)).ToArray()
+            Return temp.Select(Function(s) System.Convert.ToInt32(s)).ToArray()
 
         End Function
 

@@ -54,7 +54,7 @@ Namespace Model.Providers.WebService
             WebServiceProvider.Execute(Fundamentals.Enums.Job.DeleteTrackingWorkflowInstanceByGuid, request)
         End Sub
 
-        Public Overrides Function Save(ByVal tracking As Model.Workflow.WorkflowTrackingItem) As Integer
+        Public Overrides Function Save(ByVal tracking As GartaNia.Fundamentals.Model.Workflow.WorkflowTrackingItem) As Integer
 
             Return Nothing
         End Function

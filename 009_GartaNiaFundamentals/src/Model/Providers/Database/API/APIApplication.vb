@@ -64,7 +64,7 @@ Namespace Model.Providers.Database.API
                 comm.ExecuteNonQuery()
                 ' Read only after ExecuteNonQuery has finished, because the return value is set
                 ' once execution completes.
-                output = Convert.ToInt32(comm.Parameters("@ReturnId").Value)
+                output = System.Convert.ToInt32(comm.Parameters("@ReturnId").Value)
             Finally
                 ' Closing and disposing in Finally releases the connection even when execution
                 ' throws.

@@ -54,7 +54,7 @@ Namespace Model.Providers.Database.API
 
                 conn.Open()
                 comm.ExecuteNonQuery()
-                output = Convert.ToInt32(comm.Parameters("@return_value").Value)
+                output = System.Convert.ToInt32(comm.Parameters("@return_value").Value)
             Finally
                 ' Runs in Finally so the connection is released even when the procedure fails.
                 conn.Close()

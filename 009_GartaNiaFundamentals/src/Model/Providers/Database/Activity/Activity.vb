@@ -48,7 +48,7 @@ Public Class Activity
             ' stored anywhere.
             While reader.Read
                 ' Convert.ToInt32 throws on DBNull, so the procedure must return a value here.
-                Dim totalCount As Integer = Convert.ToInt32(reader("FullRecordsCount"))
+                Dim totalCount As Integer = System.Convert.ToInt32(reader("FullRecordsCount"))
                 For Each item As GartaNia.Fundamentals.Model.Activity In retList
                     item.FullRecordsCount = totalCount
                 Next

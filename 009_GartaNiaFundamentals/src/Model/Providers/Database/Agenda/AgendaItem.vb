@@ -128,7 +128,7 @@ Namespace Model.Providers.Database.Agenda
         newHistory.UserId = DatabaseProvider.UserId
         ' The display name is copied into the entry, so later changes to the user do not alter
         ' past history.
-        Dim userInformation = Users.UserInformation.LoadById(Provider, DatabaseProvider.UserId)
+        Dim userInformation = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, DatabaseProvider.UserId)
         If (userInformation IsNot Nothing) Then
           newHistory.UserName = userInformation.DisplayName
         Else
@@ -218,7 +218,7 @@ Namespace Model.Providers.Database.Agenda
       objectData.Responsible = dr.Responsible
       ' Each loaded item costs one extra user lookup. When the user is not found, the three
       ' Responsible user fields keep whatever the object already held.
-      Dim userInformation = Users.UserInformation.LoadById(Provider, objectData.Responsible)
+      Dim userInformation = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, objectData.Responsible)
       If (userInformation IsNot Nothing) Then
         objectData.ResponsibleUserName = userInformation.DisplayName
         objectData.ResponsibleUserAccount = userInformation.Account
@@ -288,7 +288,7 @@ Namespace Model.Providers.Database.Agenda
       objectData.Responsible = dr.Responsible
       ' Unlike the LoadById overload, only the display name is filled, and it is an empty string
       ' when the user is not found.
-      Dim userInformation = Users.UserInformation.LoadById(Provider, objectData.Responsible)
+      Dim userInformation = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, objectData.Responsible)
       If (userInformation IsNot Nothing) Then
         objectData.ResponsibleUserName = userInformation.DisplayName
       Else
@@ -510,7 +510,7 @@ Namespace Model.Providers.Database.Agenda
       objectData.MeetingId = dr.MeetingId
       objectData.Responsible = dr.Responsible
       ' Each row costs one extra user lookup. Long lists make as many lookups as rows.
-      Dim userInformation = Users.UserInformation.LoadById(Provider, objectData.Responsible)
+      Dim userInformation = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, objectData.Responsible)
       If (userInformation IsNot Nothing) Then
         objectData.ResponsibleUserName = userInformation.DisplayName
       Else

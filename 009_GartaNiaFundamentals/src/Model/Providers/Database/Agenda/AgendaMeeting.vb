@@ -457,7 +457,7 @@ Namespace Model.Providers.Database.Agenda
 				' leaves ResponsibleUser unset. Each qualifying row costs one extra lookup while
 				' this reader is still open: 20 upcoming meetings with a responsible user mean 20
 				' lookups. Provider here is the same object as DatabaseProvider.
-				If .Responsible > 0 Then .ResponsibleUser(False) = Users.User.LoadById(Provider, .Responsible, False, False)
+				If .Responsible > 0 Then .ResponsibleUser(False) = GartaNia.Fundamentals.Model.Users.User.LoadById(Provider, .Responsible, False, False)
 				.Status = dr.Status
 				.CreatedBy = dr.CreatedBy
 				.Created = dr.Created
@@ -759,7 +759,7 @@ Namespace Model.Providers.Database.Agenda
 				' This uses the same rule as the upcoming loader. Only a positive Responsible
 				' triggers a user lookup, and that lookup runs once per row while the reader is
 				' open.
-				If .Responsible > 0 Then .ResponsibleUser(False) = Users.User.LoadById(Provider, .Responsible, False, False)
+				If .Responsible > 0 Then .ResponsibleUser(False) = GartaNia.Fundamentals.Model.Users.User.LoadById(Provider, .Responsible, False, False)
 				.Status = dr.Status
 				.CreatedBy = dr.CreatedBy
 				.Created = dr.Created
@@ -1594,7 +1594,7 @@ Namespace Model.Providers.Database.Agenda
 				' Only a positive Responsible loads the user, which keeps 0 meaning no responsible
 				' person. For a single meeting this costs one lookup while the reader is
 				' positioned on its row.
-				If .Responsible > 0 Then .ResponsibleUser(False) = Users.User.LoadById(Provider, .Responsible, False, False)
+				If .Responsible > 0 Then .ResponsibleUser(False) = GartaNia.Fundamentals.Model.Users.User.LoadById(Provider, .Responsible, False, False)
 				.Status = dr.Status
 				.CreatedBy = dr.CreatedBy
 				.Created = dr.Created

@@ -269,14 +269,14 @@ Namespace Model.Providers.Database.Alert
       objectData.EventUserId = dr.EventUserId
       If objectData.EventUserId > 0 Then objectData.EventUser(False) = GartaNia.Fundamentals.Model.Users.User.LoadById(Me.Provider, objectData.EventUserId, False, False)
 
-      If General.IsCorrectDBDate(dr.Occurred) Then objectData.Occurred = dr.Occurred
-      If General.IsCorrectDBDate(dr.Expire) Then objectData.Expire = dr.Expire
-      If General.IsCorrectDBDate(dr.ShowTime) Then objectData.ShowTime = dr.ShowTime
-      If General.IsCorrectDBDate(dr.Completed) Then objectData.Completed = dr.Completed
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.Occurred) Then objectData.Occurred = dr.Occurred
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.Expire) Then objectData.Expire = dr.Expire
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.ShowTime) Then objectData.ShowTime = dr.ShowTime
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.Completed) Then objectData.Completed = dr.Completed
       objectData.Pinned = dr.Pinned
       objectData.IsFromConversationControl = dr.IsFromConversationControl
-      If General.IsCorrectDBDate(dr.ListedByUser) Then objectData.ListedByUser = dr.ListedByUser
-      If General.IsCorrectDBDate(dr.LinkFollowedByUser) Then objectData.LinkFollowedByUser = dr.LinkFollowedByUser
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.ListedByUser) Then objectData.ListedByUser = dr.ListedByUser
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.LinkFollowedByUser) Then objectData.LinkFollowedByUser = dr.LinkFollowedByUser
       objectData.DeskTopAlert = dr.DeskTopAlert
       objectData.CustomData = dr.CustomData
     End Sub
@@ -479,15 +479,15 @@ Namespace Model.Providers.Database.Alert
       objectData.EventUserId = dr.EventUserId
       If objectData.EventUserId > 0 Then objectData.EventUser(False) = GartaNia.Fundamentals.Model.Users.User.LoadById(Me.Provider, objectData.EventUserId, False, False)
 
-      If General.IsCorrectDBDate(dr.Occurred) Then objectData.Occurred = dr.Occurred
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.Occurred) Then objectData.Occurred = dr.Occurred
 
-      If General.IsCorrectDBDate(dr.Expire) Then objectData.Expire = dr.Expire
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.Expire) Then objectData.Expire = dr.Expire
 
-      If General.IsCorrectDBDate(dr.ShowTime) Then objectData.ShowTime = dr.ShowTime
-      If General.IsCorrectDBDate(dr.Completed) Then objectData.Completed = dr.Completed
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.ShowTime) Then objectData.ShowTime = dr.ShowTime
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.Completed) Then objectData.Completed = dr.Completed
       objectData.Pinned = dr.Pinned
-      If General.IsCorrectDBDate(dr.ListedByUser) Then objectData.ListedByUser = dr.ListedByUser
-      If General.IsCorrectDBDate(dr.LinkFollowedByUser) Then objectData.LinkFollowedByUser = dr.LinkFollowedByUser
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.ListedByUser) Then objectData.ListedByUser = dr.ListedByUser
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.LinkFollowedByUser) Then objectData.LinkFollowedByUser = dr.LinkFollowedByUser
       objectData.DeskTopAlert = dr.DeskTopAlert
       objectData.CustomData = dr.CustomData
     End Sub
@@ -699,7 +699,7 @@ Namespace Model.Providers.Database.Alert
       objectData.EventUserId = dr.EventUserId
       If objectData.EventUserId > 0 Then objectData.EventUser(False) = GartaNia.Fundamentals.Model.Users.User.LoadById(Me.Provider, objectData.EventUserId, False, False)
 
-      If General.IsCorrectDBDate(dr.Occurred) Then objectData.Occurred = dr.Occurred
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.Occurred) Then objectData.Occurred = dr.Occurred
       objectData.CustomData = dr.CustomData
     End Sub
 
@@ -829,7 +829,7 @@ Namespace Model.Providers.Database.Alert
       objectData.EventUserId = dr.EventUserId
       If objectData.EventUserId > 0 Then objectData.EventUser(False) = GartaNia.Fundamentals.Model.Users.User.LoadById(Me.Provider, objectData.EventUserId, False, False)
 
-      If General.IsCorrectDBDate(dr.Occurred) Then objectData.Occurred = dr.Occurred
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.Occurred) Then objectData.Occurred = dr.Occurred
       objectData.CustomData = dr.CustomData
     End Sub
 
@@ -964,17 +964,17 @@ Namespace Model.Providers.Database.Alert
       objectData.EventUserId = dr.EventUserId
       If objectData.EventUserId > 0 Then objectData.EventUser(False) = GartaNia.Fundamentals.Model.Users.User.LoadById(Me.Provider, objectData.EventUserId, False, False)
 
-      If General.IsCorrectDBDate(dr.Occurred) Then objectData.Occurred = dr.Occurred
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.Occurred) Then objectData.Occurred = dr.Occurred
 
       objectData.Pinned = dr.Pinned
       objectData.IsFromConversationControl = dr.IsFromConversationControl
-      If General.IsCorrectDBDate(dr.ListedByUser) Then objectData.ListedByUser = dr.ListedByUser
-      If General.IsCorrectDBDate(dr.LinkFollowedByUser) Then objectData.LinkFollowedByUser = dr.LinkFollowedByUser
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.ListedByUser) Then objectData.ListedByUser = dr.ListedByUser
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.LinkFollowedByUser) Then objectData.LinkFollowedByUser = dr.LinkFollowedByUser
       objectData.CustomData = dr.CustomData
 
       'AlertLoadActive_DR LB
-      If General.IsCorrectDBDate(dr.ShowTime) Then objectData.ShowTime = dr.ShowTime
-      If General.IsCorrectDBDate(dr.Expire) Then objectData.Expire = dr.Expire
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.ShowTime) Then objectData.ShowTime = dr.ShowTime
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.Expire) Then objectData.Expire = dr.Expire
       'End AlertLoadActive_DR LB
 
       'Нужно для алертов на подписи 
@@ -1160,8 +1160,8 @@ Namespace Model.Providers.Database.Alert
       objectData.EventUserId = dr.EventUserId
       If objectData.EventUserId > 0 Then objectData.EventUser(False) = GartaNia.Fundamentals.Model.Users.User.LoadById(Me.Provider, objectData.EventUserId, False, False)
 
-      If General.IsCorrectDBDate(dr.Occurred) Then objectData.Occurred = dr.Occurred
-      If General.IsCorrectDBDate(dr.ShowTime) Then objectData.ShowTime = dr.ShowTime
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.Occurred) Then objectData.Occurred = dr.Occurred
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.ShowTime) Then objectData.ShowTime = dr.ShowTime
       objectData.CustomData = dr.CustomData
     End Sub
 
@@ -1294,8 +1294,8 @@ Namespace Model.Providers.Database.Alert
       objectData.EventUserId = dr.EventUserId
       If objectData.EventUserId > 0 Then objectData.EventUser(False) = GartaNia.Fundamentals.Model.Users.User.LoadById(Me.Provider, objectData.EventUserId, False, False)
 
-      If General.IsCorrectDBDate(dr.Occurred) Then objectData.Occurred = dr.Occurred
-      If General.IsCorrectDBDate(dr.Completed) Then objectData.Completed = dr.Completed
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.Occurred) Then objectData.Occurred = dr.Occurred
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.Completed) Then objectData.Completed = dr.Completed
 
       objectData.CustomData = dr.CustomData
     End Sub
@@ -1434,13 +1434,13 @@ Namespace Model.Providers.Database.Alert
       objectData.EventUserId = dr.EventUserId
       If objectData.EventUserId > 0 Then objectData.EventUser(False) = GartaNia.Fundamentals.Model.Users.User.LoadById(Me.Provider, objectData.EventUserId, False, False)
 
-      If General.IsCorrectDBDate(dr.Occurred) Then objectData.Occurred = dr.Occurred
-      If General.IsCorrectDBDate(dr.Expire) Then objectData.Expire = dr.Expire
-      If General.IsCorrectDBDate(dr.ShowTime) Then objectData.ShowTime = dr.ShowTime
-      If General.IsCorrectDBDate(dr.Completed) Then objectData.Completed = dr.Completed
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.Occurred) Then objectData.Occurred = dr.Occurred
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.Expire) Then objectData.Expire = dr.Expire
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.ShowTime) Then objectData.ShowTime = dr.ShowTime
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.Completed) Then objectData.Completed = dr.Completed
       objectData.Pinned = dr.Pinned
-      If General.IsCorrectDBDate(dr.ListedByUser) Then objectData.ListedByUser = dr.ListedByUser
-      If General.IsCorrectDBDate(dr.LinkFollowedByUser) Then objectData.LinkFollowedByUser = dr.LinkFollowedByUser
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.ListedByUser) Then objectData.ListedByUser = dr.ListedByUser
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.LinkFollowedByUser) Then objectData.LinkFollowedByUser = dr.LinkFollowedByUser
       objectData.DeskTopAlert = dr.DeskTopAlert
       objectData.CustomData = dr.CustomData
     End Sub
@@ -1748,7 +1748,7 @@ Namespace Model.Providers.Database.Alert
 
         ' A NULL output parameter leaves the count at 0.
         If cmd.Parameters("@CountDeleted").Value IsNot DBNull.Value Then
-          countDeleted = Convert.ToInt32(cmd.Parameters("@CountDeleted").Value)
+          countDeleted = System.Convert.ToInt32(cmd.Parameters("@CountDeleted").Value)
         End If
 
         Return countDeleted

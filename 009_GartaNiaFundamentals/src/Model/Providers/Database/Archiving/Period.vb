@@ -85,7 +85,7 @@ Namespace Model.Providers.Database.Archiving
                 DBcmd.ExecuteNonQuery()
                 ' This is the id the procedure reports for the saved row. Callers should use this
                 ' value rather than the PeriodId they sent in.
-                returnId = Convert.ToInt32(DBcmd.Parameters("@ReturnId").Value)
+                returnId = System.Convert.ToInt32(DBcmd.Parameters("@ReturnId").Value)
             Finally
                 DBconn.Close()
             End Try

@@ -240,13 +240,13 @@ Namespace Model.Providers.Database.ConversationV2
                 .TableId = dr.TableId
                 .RecordId = dr.RecordId
                 .CreatedBy = dr.CreatedBy
-                .CreatedBy_DisplayName = UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name()).DisplayName
+                .CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name()).DisplayName
                 .Created = dr.Created
 
                 .LastEditedBy = dr.LastEditedBy
                 Try
                     If dr.LastEditedBy > 0 Then
-                        Dim lastEditedBy_UserInfo = UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name())
+                        Dim lastEditedBy_UserInfo = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name())
                         If Not lastEditedBy_UserInfo Is Nothing Then
                             .LastEditedBy_DisplayName = lastEditedBy_UserInfo.DisplayName
                         End If
@@ -335,19 +335,19 @@ Namespace Model.Providers.Database.ConversationV2
             ' A DBNull output leaves the matching field of conversationLoadingInfo at its previous
             ' value, which matters when the same instance is reused across pages.
             If oCmd.Parameters("@TotalCountInDB").Value IsNot DBNull.Value Then
-                conversationLoadingInfo.TotalCountInDB = Convert.ToInt32(oCmd.Parameters("@TotalCountInDB").Value)
+                conversationLoadingInfo.TotalCountInDB = System.Convert.ToInt32(oCmd.Parameters("@TotalCountInDB").Value)
             End If
             If oCmd.Parameters("@CountLoadedFromDB").Value IsNot DBNull.Value Then
-                conversationLoadingInfo.CountLoadedFromDB = Convert.ToInt32(oCmd.Parameters("@CountLoadedFromDB").Value)
+                conversationLoadingInfo.CountLoadedFromDB = System.Convert.ToInt32(oCmd.Parameters("@CountLoadedFromDB").Value)
             End If
             If oCmd.Parameters("@CountNotLoadedYet").Value IsNot DBNull.Value Then
-                conversationLoadingInfo.CountNotLoadedYet = Convert.ToInt32(oCmd.Parameters("@CountNotLoadedYet").Value)
+                conversationLoadingInfo.CountNotLoadedYet = System.Convert.ToInt32(oCmd.Parameters("@CountNotLoadedYet").Value)
             End If
             If oCmd.Parameters("@MinimalConversationIdInBunch").Value IsNot DBNull.Value Then
-                conversationLoadingInfo.MinimalConversationIdInBunch = Convert.ToInt32(oCmd.Parameters("@MinimalConversationIdInBunch").Value)
+                conversationLoadingInfo.MinimalConversationIdInBunch = System.Convert.ToInt32(oCmd.Parameters("@MinimalConversationIdInBunch").Value)
             End If
             If oCmd.Parameters("@MinimalDateInBunch").Value IsNot DBNull.Value Then
-                conversationLoadingInfo.MinimalDateInBunch = Convert.ToDateTime(oCmd.Parameters("@MinimalDateInBunch").Value)
+                conversationLoadingInfo.MinimalDateInBunch = System.Convert.ToDateTime(oCmd.Parameters("@MinimalDateInBunch").Value)
             End If
 
             If Not oCmd Is Nothing Then

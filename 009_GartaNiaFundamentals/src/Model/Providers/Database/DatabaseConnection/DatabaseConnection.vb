@@ -78,7 +78,7 @@ Namespace Model.Providers.Database.DatabaseConnection
         cm.CommandType = CommandType.StoredProcedure
         cn.Open()
         cm.ExecuteNonQuery()
-        Result = Convert.ToInt32(cm.Parameters.Item("@ReturnId").Value)
+        Result = System.Convert.ToInt32(cm.Parameters.Item("@ReturnId").Value)
       Finally
         cn.Close()
       End Try

@@ -80,7 +80,7 @@ Namespace Model.Providers.Database.DocumentsAndFiles
         ''' </summary>
         Private Sub FillProperties(ByVal fileReportDictionary As GartaNiaDictionary(Of TableId, GartaNiaDictionary(Of Integer, Model.DocumentsAndFiles.FileReportObject)), ByVal dr As LoadAllNotesDR, ByRef fileReportObjectList As GartaNiaObjectList(Of Model.DocumentsAndFiles.FileReportObject))
 
-            Dim newNote As Note = Note.Create(DatabaseProvider)
+            Dim newNote As GartaNia.Fundamentals.Model.Note = Note.Create(DatabaseProvider)
             ' Only this loader passes the subject and body through Note.XMLDecode; the folder and
             ' document note loaders store them as read.
             newNote.Subject = Note.XMLDecode(dr.Note_Subject)
@@ -309,7 +309,7 @@ Namespace Model.Providers.Database.DocumentsAndFiles
             ' An AssignedTo of 0 is reported as not assigned. A new UserInformation whose display
             ' name is the @Report_NotAssigned label stands in, and LoadById is not called with 0.
             If dr.Notification_AssignedTo = 0 Then
-                Dim notAssignedUser As UserInformation = UserInformation.Create(DatabaseProvider)
+                Dim notAssignedUser As GartaNia.Fundamentals.Model.Users.UserInformation = UserInformation.Create(DatabaseProvider)
                 notAssignedUser.DisplayName = Fundamentals.Label.GetLabel("@Report_NotAssigned", DatabaseProvider)
                 DirectCast(newNotification, TaskNotification).AssignedTo = notAssignedUser
             Else
@@ -500,11 +500,11 @@ Namespace Model.Providers.Database.DocumentsAndFiles
         End Function
         Private Sub FillProperties(ByVal fileReportDictionary As GartaNiaDictionary(Of TableId, GartaNiaDictionary(Of Integer, Model.DocumentsAndFiles.FileReportObject)), ByVal dr As LoadFileFolderNotesDR, ByRef fileReportObjectList As GartaNiaObjectList(Of Model.DocumentsAndFiles.FileReportObject))
 
-            Dim newNote As Note = Note.Create(DatabaseProvider)
+            Dim newNote As GartaNia.Fundamentals.Model.Note = Note.Create(DatabaseProvider)
             newNote.Subject = dr.Note_Subject
             newNote.Body = dr.Note_Body
             newNote.Edited = dr.Note_LastEdited
-            newNote.EditedByLoginName = UserInformation.LoadById(Provider, dr.Note_LastEditedBy, "").DisplayName
+            newNote.EditedByLoginName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.Note_LastEditedBy, "").DisplayName
 
             Dim currentTypeReportDictionary As GartaNiaDictionary(Of Integer, Model.DocumentsAndFiles.FileReportObject)
 
@@ -679,11 +679,11 @@ Namespace Model.Providers.Database.DocumentsAndFiles
         ''' here is a document.
         ''' </summary>
         Private Sub FillProperties(ByVal fileReportDicrionary As GartaNiaDictionary(Of Integer, Model.DocumentsAndFiles.FileReportObject), ByVal dr As LoadDocumentNotesDR, ByRef fileReportObjectList As GartaNiaObjectList(Of Model.DocumentsAndFiles.FileReportObject))
-            Dim newNote As Note = Note.Create(DatabaseProvider)
+            Dim newNote As GartaNia.Fundamentals.Model.Note = Note.Create(DatabaseProvider)
             newNote.Subject = dr.Note_Subject
             newNote.Body = dr.Note_Body
             newNote.Edited = dr.Note_LastEdited
-            newNote.EditedByLoginName = UserInformation.LoadById(Provider, dr.Note_LastEditedBy, "").DisplayName
+            newNote.EditedByLoginName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.Note_LastEditedBy, "").DisplayName
 
             ' The first row for a document sets its title, type and path; later rows only add
             ' their note.
@@ -1021,7 +1021,7 @@ Namespace Model.Providers.Database.DocumentsAndFiles
                     .ObjectName = dr.DocumentTitle
                     .ObjectLastEdited = dr.Document_LastEdited
                     ' The editor id is stored as the user's display name.
-                    .ObjectLastEditedBy = UserInformation.LoadById(Provider, dr.Document_LastEditedBy, "").DisplayName
+                    .ObjectLastEditedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.Document_LastEditedBy, "").DisplayName
                     .ObjectType = dr.Document_DocumentType
                     .FileTypes.Add(dr.Document_DocumentFormat)
                     .ObjectDescription = dr.Document_Description

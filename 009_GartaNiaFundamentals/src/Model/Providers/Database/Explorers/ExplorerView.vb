@@ -267,15 +267,15 @@ Namespace Model.Providers.Database.Explorers
                     ' id the view came in with. A Columns of Nothing skips this whole block and
                     ' leaves stored columns untouched. An empty Columns list deletes every stored
                     ' column of the view.
-                    Dim existingColumns As GartaNiaObjectList(Of ExplorerColumnDescriptor) = ExplorerColumnDescriptor.LoadByExplorerViewId(DatabaseProvider, retVal)
+                    Dim existingColumns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor) = ExplorerColumnDescriptor.LoadByExplorerViewId(DatabaseProvider, retVal)
 
                     If existingColumns IsNot Nothing Then
-                        For Each existingColumn As ExplorerColumnDescriptor In existingColumns
+                        For Each existingColumn As GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor In existingColumns
                             ' found starts True and becomes False as soon as a submitted column
                             ' has the same id. So it stays True only for stored columns that the
                             ' caller left out of Columns, and only those are deleted.
                             Dim found As Boolean = True
-                            For Each newColumn As ExplorerColumnDescriptor In explorerView.Columns
+                            For Each newColumn As GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor In explorerView.Columns
                                 If newColumn.ExplorerColumnDescriptorId = existingColumn.ExplorerColumnDescriptorId Then
                                     found = False
                                     Exit For
@@ -292,7 +292,7 @@ Namespace Model.Providers.Database.Explorers
                     ' Each column is stamped with the returned view id before saving, so the
                     ' columns of a newly created view attach to its new row. New and kept columns
                     ' go through the same Save call.
-                    For Each columnDescriptor As ExplorerColumnDescriptor In explorerView.Columns
+                    For Each columnDescriptor As GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor In explorerView.Columns
                         'Update new or existing column information
                         columnDescriptor.ExplorerViewId = retVal
                         columnDescriptor.Save()
@@ -453,10 +453,10 @@ Namespace Model.Providers.Database.Explorers
                 .Created = dr.Created
                 ' One lookup for the creator and one for the last editor on every row, even when
                 ' both are the same user.
-                .CreatedBy_DisplayName = Users.UserInformation.LoadById(Provider, dr.CreatedBy, "").DisplayName
+                .CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, "").DisplayName
                 .LastEditedBy = dr.LastEditedBy
                 .LastEdited = dr.LastEdited
-                .LastEditedBy_DisplayName = Users.UserInformation.LoadById(Provider, dr.LastEditedBy, "").DisplayName
+                .LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, "").DisplayName
                 ' Columns are loaded by the id from this row, one query per view.
                 If loadColumnData Then .Columns = DatabaseProvider.ExplorerColumnDescriptor.LoadByExplorerViewId(dr.ExplorerViewId)
 
@@ -495,10 +495,10 @@ Namespace Model.Providers.Database.Explorers
                 .Shared = dr.SharedToGroups Or dr.SharedToUsers
                 .CreatedBy = dr.CreatedBy
                 .Created = dr.Created
-                .CreatedBy_DisplayName = Users.UserInformation.LoadById(Provider, dr.CreatedBy, "").DisplayName
+                .CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, "").DisplayName
                 .LastEditedBy = dr.LastEditedBy
                 .LastEdited = dr.LastEdited
-                .LastEditedBy_DisplayName = Users.UserInformation.LoadById(Provider, dr.LastEditedBy, "").DisplayName
+                .LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, "").DisplayName
 
                 .AllowOnOU = dr.AllowOnOU
                 .AllowOnOUFolder = dr.AllowOnOUFolder
@@ -538,10 +538,10 @@ Namespace Model.Providers.Database.Explorers
                 .Shared = dr.SharedToGroups Or dr.SharedToUsers
                 .CreatedBy = dr.CreatedBy
                 .Created = dr.Created
-                .CreatedBy_DisplayName = Users.UserInformation.LoadById(Provider, dr.CreatedBy, "").DisplayName
+                .CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, "").DisplayName
                 .LastEditedBy = dr.LastEditedBy
                 .LastEdited = dr.LastEdited
-                .LastEditedBy_DisplayName = Users.UserInformation.LoadById(Provider, dr.LastEditedBy, "").DisplayName
+                .LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, "").DisplayName
 
                 .AllowOnOU = dr.AllowOnOU
                 .AllowOnOUFolder = dr.AllowOnOUFolder
@@ -578,10 +578,10 @@ Namespace Model.Providers.Database.Explorers
                 .Shared = dr.SharedToGroups Or dr.SharedToUsers
                 .CreatedBy = dr.CreatedBy
                 .Created = dr.Created
-                .CreatedBy_DisplayName = Users.UserInformation.LoadById(Provider, dr.CreatedBy, "").DisplayName
+                .CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, "").DisplayName
                 .LastEditedBy = dr.LastEditedBy
                 .LastEdited = dr.LastEdited
-                .LastEditedBy_DisplayName = Users.UserInformation.LoadById(Provider, dr.LastEditedBy, "").DisplayName
+                .LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, "").DisplayName
                 ' Column loading sits between the audit fields and the flags here; the mapped
                 ' values are the same as in the other overloads.
                 If loadColumnData Then .Columns = DatabaseProvider.ExplorerColumnDescriptor.LoadByExplorerViewId(dr.ExplorerViewId)

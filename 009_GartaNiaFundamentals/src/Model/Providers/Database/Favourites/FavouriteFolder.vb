@@ -98,7 +98,7 @@ Namespace Model.Providers.Database.Favourites
             ObjectData.IsShared = dr.IsShared
             ObjectData.HasChildDocuments = dr.HasChildDocuments
             ' Looks up the creator's display name once per row, on top of the folder query.
-            ObjectData.CreatedBy_DisplayName = UserInformation.LoadById(Provider, dr.UserId, "").DisplayName
+            ObjectData.CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.UserId, "").DisplayName
         End Sub
         ''' <summary>
         ''' The caller owns the returned reader and must close it. Closing it is the only thing that
@@ -236,7 +236,7 @@ Namespace Model.Providers.Database.Favourites
             ObjectData.TableId = CType(dr.TableId, TableId)
             ObjectData.HasChildren = dr.HasChildren
             ObjectData.HasChildDocuments = dr.HasChildDocuments
-            ObjectData.CreatedBy_DisplayName = UserInformation.LoadById(Provider, dr.UserId, "").DisplayName
+            ObjectData.CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.UserId, "").DisplayName
         End Sub
         Private Function FavouriteFolderLoadByUserId_DR(ByVal userId As Integer, ByVal showChildrenIndicationForContent As Boolean) As SqlDataReader
             Dim conDB As New SqlConnection(DatabaseProvider.ConnectionString)

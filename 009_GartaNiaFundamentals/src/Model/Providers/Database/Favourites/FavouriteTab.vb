@@ -120,7 +120,7 @@ Namespace Model.Providers.Database.Favourites
         ' A row with FavouriteTabId 0 is the recently-used entry. Its name comes from the
         ' "@General_RecentlyUsed" label instead of the stored Name.
         If dr.FavouriteTabId = 0 Then
-          .Name = GetLabel("@General_RecentlyUsed", DatabaseProvider)
+          .Name = GartaNia.Fundamentals.Label.GetLabel("@General_RecentlyUsed", DatabaseProvider)
         Else
           .Name = dr.Name
         End If
@@ -199,7 +199,7 @@ Namespace Model.Providers.Database.Favourites
       With ObjectData
         .FavouriteTabId = dr.FavouriteTabId
         If dr.FavouriteTabId = 0 Then
-          .Name = GetLabel("@General_RecentlyUsed", DatabaseProvider)
+          .Name = GartaNia.Fundamentals.Label.GetLabel("@General_RecentlyUsed", DatabaseProvider)
         Else
           .Name = dr.Name
         End If

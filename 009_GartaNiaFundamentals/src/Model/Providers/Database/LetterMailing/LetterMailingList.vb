@@ -122,7 +122,7 @@ Namespace Model.Providers.Database.LetterMailing
             ' This makes one user lookup per list row while the reader, and so its connection, is
             ' still open. Ten lists mean ten extra lookups.
             objectData.SharedBy_DisplayName =
-                Users.UserInformation.LoadById(Provider, dr.CreatedBy, "").DisplayName
+                GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, "").DisplayName
         End Sub
 
         Private Function LetterMailingListLoadByUserId_DR(userId As Integer) As SqlClient.SqlDataReader
@@ -950,7 +950,7 @@ Namespace Model.Providers.Database.LetterMailing
         ''' <summary>
         ''' This returns both persons and companies in the order the procedure yields them.
         ''' </summary>
-        Public Overrides Function LoadAllContacts(letterMailingListId As Integer, Optional loadCompanyName As Boolean = False) As GartaNiaObjectList(Of Contact)
+        Public Overrides Function LoadAllContacts(letterMailingListId As Integer, Optional loadCompanyName As Boolean = False) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.AddressBook.Contact)
             Dim objectList As New GartaNiaObjectList(Of Contact)
             Dim dr As LetterMailingList_LoadAllContacts
             Try

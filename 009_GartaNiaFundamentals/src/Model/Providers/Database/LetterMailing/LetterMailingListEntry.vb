@@ -165,7 +165,7 @@ Namespace Model.Providers.Database.LetterMailing
         .ContactReplacement = dr.ContactReplacement
         .AddressPriority = CType(dr.AddressPriority, AddressPriority)
         .Sender = dr.Sender
-        Dim senderInformation As UserInformation = Nothing
+        Dim senderInformation As GartaNia.Fundamentals.Model.Users.UserInformation = Nothing
         ' A sender id of zero or below is never looked up. The display name is empty in that case,
         ' and also when the lookup returns Nothing.
         If (dr.Sender > 0) Then
@@ -304,7 +304,7 @@ Namespace Model.Providers.Database.LetterMailing
         .ContactReplacement = dr.ContactReplacement
         .AddressPriority = CType(dr.AddressPriority, AddressPriority)
         .Sender = dr.Sender
-        Dim senderInformation As UserInformation = Nothing
+        Dim senderInformation As GartaNia.Fundamentals.Model.Users.UserInformation = Nothing
         If (dr.Sender > 0) Then
           senderInformation = UserInformation.LoadById(Me.Provider, dr.Sender)
         End If

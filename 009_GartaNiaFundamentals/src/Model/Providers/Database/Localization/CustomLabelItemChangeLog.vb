@@ -47,7 +47,7 @@ Namespace Model.Providers.Database.Localization
             Dim cmd As New SqlCommand("CustomLabelItemChangeLog_LoadByLabelItem", cn)
             cmd.Parameters.Add("@Alias ", SqlDbType.NVarChar, 255).Value = labelItem.Label.Alias
             cmd.Parameters.Add("@LabelItemId", SqlDbType.Int).Value = labelItem.LabelItemId
-            cmd.Parameters.Add("@Language", SqlDbType.Int).Value = Convert.ToInt32(labelItem.Language.cpb)
+            cmd.Parameters.Add("@Language", SqlDbType.Int).Value = System.Convert.ToInt32(labelItem.Language.cpb)
             cmd.Parameters.Add("@Type", SqlDbType.Int).Value = labelItem.TypeLabelItem
             cmd.CommandType = CommandType.StoredProcedure
             cn.Open()

@@ -69,7 +69,7 @@ Namespace Model.Providers.Database.Localization
                         Dim _ElapsedTime As TimeSpan = New TimeSpan
                         _ElapsedTime = Date.Now.Subtract(_StartTime)
 
-                        Dim _DebugText As New Text.StringBuilder
+                        Dim _DebugText As New System.Text.StringBuilder
 
                         _DebugText.AppendLine(String.Format("LabelList (FillGartaNiaObjectList): {0} ms",
                                                             _ElapsedTime.TotalMilliseconds.ToString("N0")))

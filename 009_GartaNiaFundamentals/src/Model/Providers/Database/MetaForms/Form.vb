@@ -591,7 +591,7 @@ Namespace Model.Providers.Database.MetaForms
         ' Init the tabcontrol.
         Dim tabControl = New TabControl(xml)
 
-        Dim tabItem As TabItem
+        Dim tabItem As GartaNia.Fundamentals.Objects.Designer.Xaml.TabItem
 
         Dim grid As Grid
 
@@ -613,7 +613,7 @@ Namespace Model.Providers.Database.MetaForms
             ' Usage rows already written for this tab stay in place.
             grid = CType(tabItem.Controls.Item(0), Grid)
 
-            For Each buildcontrol As XamlControl In grid.Controls
+            For Each buildcontrol As GartaNia.Fundamentals.Objects.Designer.Xaml.XamlControl In grid.Controls
               ' -1 marks a control whose BaseFieldAlias matches no field name. Such controls are
               ' still saved, with -1 as @FormFieldId.
               formFieldId = -1
@@ -718,7 +718,7 @@ Namespace Model.Providers.Database.MetaForms
 
     End Function
 
-    Public Sub SaveFieldUsage(buildControl As XamlControl, FormFileId As Integer, FormId As Integer, FormTabItemId As Integer)
+    Public Sub SaveFieldUsage(buildControl As GartaNia.Fundamentals.Objects.Designer.Xaml.XamlControl, FormFileId As Integer, FormId As Integer, FormTabItemId As Integer)
       ' Init the SQL Connection.
       Dim myConnection As New Microsoft.Data.SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
       Dim myCommand As New Microsoft.Data.SqlClient.SqlCommand("FormFieldUsage_Save", myConnection)

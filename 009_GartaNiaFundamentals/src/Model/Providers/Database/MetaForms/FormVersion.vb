@@ -85,7 +85,7 @@ Public Class FormVersion
         ObjectData.Created = dr.Created
         ' The creator is stored three ways: as a UserInformation loaded from id and name, and as
         ' the raw id and the raw name.
-        ObjectData.CreatedBy = UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name)
+        ObjectData.CreatedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name)
         ObjectData.CreatedBy_Id = dr.CreatedBy
         ObjectData.CreatedBy_Name = dr.CreatedBy_Name
         ObjectData.FormId = dr.FormId
@@ -98,7 +98,7 @@ Public Class FormVersion
     Private Sub FillProperties(ObjectData As Model.MetaForms.FormVersion, dr As GetByIdVersion)
         ObjectData.FormVersionId = dr.Id
         ObjectData.Created = dr.Created
-        ObjectData.CreatedBy = UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name)
+        ObjectData.CreatedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name)
         ObjectData.CreatedBy_Id = dr.CreatedBy
         ObjectData.CreatedBy_Name = dr.CreatedBy_Name
         ObjectData.FormId = dr.FormId

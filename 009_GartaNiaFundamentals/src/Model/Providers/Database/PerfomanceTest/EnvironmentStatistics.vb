@@ -278,72 +278,72 @@ Public Class EnvironmentStatistics
                 ' Each field falls back to a default when the procedure returns NULL: 0 for
                 ' numbers, String.Empty for text, MIN_DATE for dates.
                 Dim counterCorrectAddresses As Integer = 0
-                If command.Parameters("@Sett675CountCorrectAddresses").Value IsNot DBNull.Value Then counterCorrectAddresses = Convert.ToInt32(command.Parameters("@Sett675CountCorrectAddresses").Value)
+                If command.Parameters("@Sett675CountCorrectAddresses").Value IsNot DBNull.Value Then counterCorrectAddresses = System.Convert.ToInt32(command.Parameters("@Sett675CountCorrectAddresses").Value)
 
                 Dim minSize As Integer = 0
-                If command.Parameters("@Sett676MinSize").Value IsNot DBNull.Value Then minSize = Convert.ToInt32(command.Parameters("@Sett676MinSize").Value)
+                If command.Parameters("@Sett676MinSize").Value IsNot DBNull.Value Then minSize = System.Convert.ToInt32(command.Parameters("@Sett676MinSize").Value)
 
-                Dim lastDateTimeCheck As DateTime = MIN_DATE
+                Dim lastDateTimeCheck As DateTime = GartaNia.Fundamentals.General.MIN_DATE
                 ' A stored date for which IsDateNearExtremDate holds is treated like NULL, so
                 ' callers get MIN_DATE rather than that date.
-                If command.Parameters("@Sett680LastDateTimeCheck").Value IsNot DBNull.Value AndAlso Not IsDateNearExtremDate(Convert.ToDateTime(command.Parameters("@Sett680LastDateTimeCheck").Value)) Then lastDateTimeCheck = Convert.ToDateTime(command.Parameters("@Sett680LastDateTimeCheck").Value)
+                If command.Parameters("@Sett680LastDateTimeCheck").Value IsNot DBNull.Value AndAlso Not GartaNia.Fundamentals.General.IsDateNearExtremDate(System.Convert.ToDateTime(command.Parameters("@Sett680LastDateTimeCheck").Value)) Then lastDateTimeCheck = System.Convert.ToDateTime(command.Parameters("@Sett680LastDateTimeCheck").Value)
 
                 Dim DSIPAddress As String = String.Empty
-                If command.Parameters("@DSIPAddress").Value IsNot DBNull.Value Then DSIPAddress = Convert.ToString(command.Parameters("@DSIPAddress").Value)
+                If command.Parameters("@DSIPAddress").Value IsNot DBNull.Value Then DSIPAddress = System.Convert.ToString(command.Parameters("@DSIPAddress").Value)
 
                 Dim DSComputerName As String = String.Empty
-                If command.Parameters("@DSComputerName").Value IsNot DBNull.Value Then DSComputerName = Convert.ToString(command.Parameters("@DSComputerName").Value)
+                If command.Parameters("@DSComputerName").Value IsNot DBNull.Value Then DSComputerName = System.Convert.ToString(command.Parameters("@DSComputerName").Value)
 
                 Dim DSSourceConfigEnum As Integer = 0
-                If command.Parameters("@DSSourceConfigEnum").Value IsNot DBNull.Value Then DSSourceConfigEnum = Convert.ToInt32(command.Parameters("@DSSourceConfigEnum").Value)
+                If command.Parameters("@DSSourceConfigEnum").Value IsNot DBNull.Value Then DSSourceConfigEnum = System.Convert.ToInt32(command.Parameters("@DSSourceConfigEnum").Value)
 
-                Dim DSDate As DateTime = MIN_DATE
-                If command.Parameters("@DSDate").Value IsNot DBNull.Value AndAlso Not IsDateNearExtremDate(Convert.ToDateTime(command.Parameters("@DSDate").Value)) Then DSDate = Convert.ToDateTime(command.Parameters("@DSDate").Value)
+                Dim DSDate As DateTime = GartaNia.Fundamentals.General.MIN_DATE
+                If command.Parameters("@DSDate").Value IsNot DBNull.Value AndAlso Not GartaNia.Fundamentals.General.IsDateNearExtremDate(System.Convert.ToDateTime(command.Parameters("@DSDate").Value)) Then DSDate = System.Convert.ToDateTime(command.Parameters("@DSDate").Value)
 
                 Dim DSDriveName As String = String.Empty
-                If command.Parameters("@DSDriveName").Value IsNot DBNull.Value Then DSDriveName = Convert.ToString(command.Parameters("@DSDriveName").Value)
+                If command.Parameters("@DSDriveName").Value IsNot DBNull.Value Then DSDriveName = System.Convert.ToString(command.Parameters("@DSDriveName").Value)
 
                 Dim DSDriveFreeSpace As Integer = 0
-                If command.Parameters("@DSDriveFreeSpace").Value IsNot DBNull.Value Then DSDriveFreeSpace = Convert.ToInt32(command.Parameters("@DSDriveFreeSpace").Value)
+                If command.Parameters("@DSDriveFreeSpace").Value IsNot DBNull.Value Then DSDriveFreeSpace = System.Convert.ToInt32(command.Parameters("@DSDriveFreeSpace").Value)
 
-                Dim DSLastCheckLowFreeSpace As DateTime = MIN_DATE
-                If command.Parameters("@DSLastCheckLowFreeSpace").Value IsNot DBNull.Value AndAlso Not IsDateNearExtremDate(Convert.ToDateTime(command.Parameters("@DSLastCheckLowFreeSpace").Value)) Then DSLastCheckLowFreeSpace = Convert.ToDateTime(command.Parameters("@DSLastCheckLowFreeSpace").Value)
+                Dim DSLastCheckLowFreeSpace As DateTime = GartaNia.Fundamentals.General.MIN_DATE
+                If command.Parameters("@DSLastCheckLowFreeSpace").Value IsNot DBNull.Value AndAlso Not GartaNia.Fundamentals.General.IsDateNearExtremDate(System.Convert.ToDateTime(command.Parameters("@DSLastCheckLowFreeSpace").Value)) Then DSLastCheckLowFreeSpace = System.Convert.ToDateTime(command.Parameters("@DSLastCheckLowFreeSpace").Value)
 
                 Dim DSWindowsDriveName As String = String.Empty
-                If command.Parameters("@DSWindowsDriveName").Value IsNot DBNull.Value Then DSWindowsDriveName = Convert.ToString(command.Parameters("@DSWindowsDriveName").Value)
+                If command.Parameters("@DSWindowsDriveName").Value IsNot DBNull.Value Then DSWindowsDriveName = System.Convert.ToString(command.Parameters("@DSWindowsDriveName").Value)
 
                 Dim DSWindowsDriveFreeSpace As Integer = 0
-                If command.Parameters("@DSWindowsDriveFreeSpace").Value IsNot DBNull.Value Then DSWindowsDriveFreeSpace = Convert.ToInt32(command.Parameters("@DSWindowsDriveFreeSpace").Value)
+                If command.Parameters("@DSWindowsDriveFreeSpace").Value IsNot DBNull.Value Then DSWindowsDriveFreeSpace = System.Convert.ToInt32(command.Parameters("@DSWindowsDriveFreeSpace").Value)
 
                 Dim SQLIPAddress As String = String.Empty
-                If command.Parameters("@SQLIPAddress").Value IsNot DBNull.Value Then SQLIPAddress = Convert.ToString(command.Parameters("@SQLIPAddress").Value)
+                If command.Parameters("@SQLIPAddress").Value IsNot DBNull.Value Then SQLIPAddress = System.Convert.ToString(command.Parameters("@SQLIPAddress").Value)
 
                 Dim SQLComputerName As String = String.Empty
-                If command.Parameters("@SQLComputerName").Value IsNot DBNull.Value Then SQLComputerName = Convert.ToString(command.Parameters("@SQLComputerName").Value)
+                If command.Parameters("@SQLComputerName").Value IsNot DBNull.Value Then SQLComputerName = System.Convert.ToString(command.Parameters("@SQLComputerName").Value)
 
                 Dim SQLSourceConfigEnum As Integer = 0
-                If command.Parameters("@SQLSourceConfigEnum").Value IsNot DBNull.Value Then SQLSourceConfigEnum = Convert.ToInt32(command.Parameters("@SQLSourceConfigEnum").Value)
+                If command.Parameters("@SQLSourceConfigEnum").Value IsNot DBNull.Value Then SQLSourceConfigEnum = System.Convert.ToInt32(command.Parameters("@SQLSourceConfigEnum").Value)
 
-                Dim SQLDate As DateTime = MIN_DATE
-                If command.Parameters("@SQLDate").Value IsNot DBNull.Value AndAlso Not IsDateNearExtremDate(Convert.ToDateTime(command.Parameters("@SQLDate").Value)) Then SQLDate = Convert.ToDateTime(command.Parameters("@SQLDate").Value)
+                Dim SQLDate As DateTime = GartaNia.Fundamentals.General.MIN_DATE
+                If command.Parameters("@SQLDate").Value IsNot DBNull.Value AndAlso Not GartaNia.Fundamentals.General.IsDateNearExtremDate(System.Convert.ToDateTime(command.Parameters("@SQLDate").Value)) Then SQLDate = System.Convert.ToDateTime(command.Parameters("@SQLDate").Value)
 
                 Dim SQLDataDriveName As String = String.Empty
-                If command.Parameters("@SQLDataDriveName").Value IsNot DBNull.Value Then SQLDataDriveName = Convert.ToString(command.Parameters("@SQLDataDriveName").Value)
+                If command.Parameters("@SQLDataDriveName").Value IsNot DBNull.Value Then SQLDataDriveName = System.Convert.ToString(command.Parameters("@SQLDataDriveName").Value)
 
                 Dim SQLDataDriveFreeSpace As Integer = 0
-                If command.Parameters("@SQLDataDriveFreeSpace").Value IsNot DBNull.Value Then SQLDataDriveFreeSpace = Convert.ToInt32(command.Parameters("@SQLDataDriveFreeSpace").Value)
+                If command.Parameters("@SQLDataDriveFreeSpace").Value IsNot DBNull.Value Then SQLDataDriveFreeSpace = System.Convert.ToInt32(command.Parameters("@SQLDataDriveFreeSpace").Value)
 
                 Dim SQLLogDriveName As String = String.Empty
-                If command.Parameters("@SQLLogDriveName").Value IsNot DBNull.Value Then SQLLogDriveName = Convert.ToString(command.Parameters("@SQLLogDriveName").Value)
+                If command.Parameters("@SQLLogDriveName").Value IsNot DBNull.Value Then SQLLogDriveName = System.Convert.ToString(command.Parameters("@SQLLogDriveName").Value)
 
                 Dim SQLLogDriveFreeSpace As Integer = 0
-                If command.Parameters("@SQLLogDriveFreeSpace").Value IsNot DBNull.Value Then SQLLogDriveFreeSpace = Convert.ToInt32(command.Parameters("@SQLLogDriveFreeSpace").Value)
+                If command.Parameters("@SQLLogDriveFreeSpace").Value IsNot DBNull.Value Then SQLLogDriveFreeSpace = System.Convert.ToInt32(command.Parameters("@SQLLogDriveFreeSpace").Value)
 
                 Dim SQLWindowsDriveName As String = String.Empty
-                If command.Parameters("@SQLWindowsDriveName").Value IsNot DBNull.Value Then SQLWindowsDriveName = Convert.ToString(command.Parameters("@SQLWindowsDriveName").Value)
+                If command.Parameters("@SQLWindowsDriveName").Value IsNot DBNull.Value Then SQLWindowsDriveName = System.Convert.ToString(command.Parameters("@SQLWindowsDriveName").Value)
 
                 Dim SQLWindowsDriveFreeSpace As Integer = 0
-                If command.Parameters("@SQLWindowsDriveFreeSpace").Value IsNot DBNull.Value Then SQLWindowsDriveFreeSpace = Convert.ToInt32(command.Parameters("@SQLWindowsDriveFreeSpace").Value)
+                If command.Parameters("@SQLWindowsDriveFreeSpace").Value IsNot DBNull.Value Then SQLWindowsDriveFreeSpace = System.Convert.ToInt32(command.Parameters("@SQLWindowsDriveFreeSpace").Value)
 
 
                 ' Built only after every field converts. One failed conversion leaves systemDisks
@@ -461,7 +461,7 @@ Public Class EnvironmentStatistics
     ''' throws and the catch handles it.
     ''' </summary>
     Public Overrides Function GetLatestDateSendReport() As DateTime
-        Dim latestDateSendReport As DateTime = MIN_DATE
+        Dim latestDateSendReport As DateTime = GartaNia.Fundamentals.General.MIN_DATE
         Dim connection As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
         Try
             Dim command As New SqlClient.SqlCommand("EnvironmentStatistics_GetLatestDateSendReport", connection)
@@ -478,7 +478,7 @@ Public Class EnvironmentStatistics
             latestDateSendReport = CDate(command.Parameters("@ReturnDate").Value)
 
         Catch ex As Exception
-            latestDateSendReport = MIN_DATE
+            latestDateSendReport = GartaNia.Fundamentals.General.MIN_DATE
         Finally
             connection.Close()
         End Try

@@ -76,7 +76,7 @@ Namespace Model.Providers.Database.PerfomanceTest
             PerfomanceTestResult.UserId = DatabaseProvider.UserId
             ' LoadById runs outside the Try, so a failure here throws to the caller instead of
             ' producing a Failed result.
-            PerfomanceTestResult.UserName = Users.UserInformation.LoadById(DatabaseProvider, DatabaseProvider.UserId).DisplayName
+            PerfomanceTestResult.UserName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(DatabaseProvider, DatabaseProvider.UserId).DisplayName
             PerfomanceTestResult.TypeOfTest = Fundamentals.Model.PerfomanceTest.PerfomanceTestResult.TestType.DataBaseInsert
 
             ' The long command timeout (600 seconds, ten minutes) and the longer-timeout
@@ -89,7 +89,7 @@ Namespace Model.Providers.Database.PerfomanceTest
             Try
                 ' The same random number and timestamp go into both the XML document and the @Int
                 ' and @Date parameters, so every inserted row carries one matching set of values.
-                Dim rnd As Integer = CInt(General.RndRange(0, Int32.MaxValue - 1))
+                Dim rnd As Integer = CInt(GartaNia.Fundamentals.General.RndRange(0, Int32.MaxValue - 1))
                 Dim NowDateTime As DateTime = DateTime.Now
                 Dim errorMessage As String = String.Empty
                 ' This text is also sent as @Str, which is declared with size 255, so any change
@@ -118,9 +118,9 @@ Namespace Model.Providers.Database.PerfomanceTest
                 dnCommand.ExecuteNonQuery()
                 ' Convert.ToInt32 throws on DBNull, so the procedure must always set @DurationMS.
                 ' Otherwise the test is reported as Failed even though the rows were inserted.
-                Dim Duration As Integer = Convert.ToInt32(dnCommand.Parameters("@DurationMS").Value)
-                Dim PCName As String = Convert.ToString(dnCommand.Parameters("@PCName").Value)
-                Dim TestDate As DateTime = Convert.ToDateTime(dnCommand.Parameters("@TestDate").Value)
+                Dim Duration As Integer = System.Convert.ToInt32(dnCommand.Parameters("@DurationMS").Value)
+                Dim PCName As String = System.Convert.ToString(dnCommand.Parameters("@PCName").Value)
+                Dim TestDate As DateTime = System.Convert.ToDateTime(dnCommand.Parameters("@TestDate").Value)
                 PerfomanceTestResult.PCName = PCName
                 PerfomanceTestResult.TestDate = TestDate
                 PerfomanceTestResult.Duration = Duration
@@ -173,7 +173,7 @@ Namespace Model.Providers.Database.PerfomanceTest
         Public Overrides Function DataBaseQueryLike(searchString As String) As Fundamentals.Model.PerfomanceTest.PerfomanceTestResult
             Dim PerfomanceTestResult As New Fundamentals.Model.PerfomanceTest.PerfomanceTestResult(DatabaseProvider)
             PerfomanceTestResult.UserId = DatabaseProvider.UserId
-            PerfomanceTestResult.UserName = Users.UserInformation.LoadById(DatabaseProvider, DatabaseProvider.UserId).DisplayName
+            PerfomanceTestResult.UserName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(DatabaseProvider, DatabaseProvider.UserId).DisplayName
             PerfomanceTestResult.TypeOfTest = Fundamentals.Model.PerfomanceTest.PerfomanceTestResult.TestType.DataBaseQueryLike
 
             Dim dnConnection As New SqlClient.SqlConnection(DatabaseProvider.ConnectionStringWithDecupleTimeOut)
@@ -191,9 +191,9 @@ Namespace Model.Providers.Database.PerfomanceTest
                 End With
                 dnConnection.Open()
                 dnCommand.ExecuteNonQuery()
-                Dim Duration As Integer = Convert.ToInt32(dnCommand.Parameters("@DurationMS").Value)
-                Dim PCName As String = Convert.ToString(dnCommand.Parameters("@PCName").Value)
-                Dim TestDate As DateTime = Convert.ToDateTime(dnCommand.Parameters("@TestDate").Value)
+                Dim Duration As Integer = System.Convert.ToInt32(dnCommand.Parameters("@DurationMS").Value)
+                Dim PCName As String = System.Convert.ToString(dnCommand.Parameters("@PCName").Value)
+                Dim TestDate As DateTime = System.Convert.ToDateTime(dnCommand.Parameters("@TestDate").Value)
                 PerfomanceTestResult.PCName = PCName
                 PerfomanceTestResult.TestDate = TestDate
                 PerfomanceTestResult.Duration = Duration
@@ -253,7 +253,7 @@ Namespace Model.Providers.Database.PerfomanceTest
             Dim Start As DateTime = DateTime.Now
             Dim PerfomanceTestResult As New Fundamentals.Model.PerfomanceTest.PerfomanceTestResult(DatabaseProvider)
             PerfomanceTestResult.UserId = DatabaseProvider.UserId
-            PerfomanceTestResult.UserName = Users.UserInformation.LoadById(DatabaseProvider, DatabaseProvider.UserId).DisplayName
+            PerfomanceTestResult.UserName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(DatabaseProvider, DatabaseProvider.UserId).DisplayName
             ' Unlike the server-timed tests, the PC name and date here are the client's.
             PerfomanceTestResult.PCName = Environment.MachineName
             PerfomanceTestResult.TestDate = DateTime.Now
@@ -358,7 +358,7 @@ Namespace Model.Providers.Database.PerfomanceTest
         Public Overrides Function AddressBookHeavySelect(contactListId As Integer, letter As String) As Fundamentals.Model.PerfomanceTest.PerfomanceTestResult
             Dim PerfomanceTestResult As New Fundamentals.Model.PerfomanceTest.PerfomanceTestResult(DatabaseProvider)
             PerfomanceTestResult.UserId = DatabaseProvider.UserId
-            PerfomanceTestResult.UserName = Users.UserInformation.LoadById(DatabaseProvider, DatabaseProvider.UserId).DisplayName
+            PerfomanceTestResult.UserName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(DatabaseProvider, DatabaseProvider.UserId).DisplayName
             PerfomanceTestResult.PCName = Environment.MachineName
             PerfomanceTestResult.TestDate = DateTime.Now
             PerfomanceTestResult.TypeOfTest = Fundamentals.Model.PerfomanceTest.PerfomanceTestResult.TestType.AddressBookHeavySelect
@@ -421,10 +421,10 @@ Namespace Model.Providers.Database.PerfomanceTest
             cmdGetContacts.ExecuteNonQuery()
             gartaNiaConnection.Close()
 
-            totalContactsInList = Convert.ToInt32(cmdGetContacts.Parameters("@totalContactsInList").Value)
-            totalContactsInLetter = Convert.ToInt32(cmdGetContacts.Parameters("@totalContactsInLetter").Value)
-            visibleContactsInList = Convert.ToInt32(cmdGetContacts.Parameters("@visibleContactsInList").Value)
-            visibleContactsInLetter = Convert.ToInt32(cmdGetContacts.Parameters("@visibleContactsInLetter").Value)
+            totalContactsInList = System.Convert.ToInt32(cmdGetContacts.Parameters("@totalContactsInList").Value)
+            totalContactsInLetter = System.Convert.ToInt32(cmdGetContacts.Parameters("@totalContactsInLetter").Value)
+            visibleContactsInList = System.Convert.ToInt32(cmdGetContacts.Parameters("@visibleContactsInList").Value)
+            visibleContactsInLetter = System.Convert.ToInt32(cmdGetContacts.Parameters("@visibleContactsInLetter").Value)
         End Sub
 
         ''' <summary>

@@ -74,119 +74,119 @@ Namespace Model.Providers.Database.PerfomanceTest
             serverName = String.Empty
             ' Each output parameter that comes back NULL keeps the default set just above it.
             If CType(.Parameters.Item("@ServerName").Value, Object) IsNot DBNull.Value Then
-              serverName = Convert.ToString(.Parameters.Item("@ServerName").Value)
+              serverName = System.Convert.ToString(.Parameters.Item("@ServerName").Value)
             End If
 
             Dim engineEdition As Int32
 
             engineEdition = 0
             If CType(.Parameters.Item("@EngineEdition").Value, Object) IsNot DBNull.Value Then
-              engineEdition = Convert.ToInt32(.Parameters.Item("@EngineEdition").Value)
+              engineEdition = System.Convert.ToInt32(.Parameters.Item("@EngineEdition").Value)
             End If
 
             Dim editionId As Int64
 
             editionId = 0
             If CType(.Parameters.Item("@EditionID").Value, Object) IsNot DBNull.Value Then
-              editionId = Convert.ToInt64(.Parameters.Item("@EditionID").Value)
+              editionId = System.Convert.ToInt64(.Parameters.Item("@EditionID").Value)
             End If
 
             Dim editionName As String
 
             editionName = String.Empty
             If CType(.Parameters.Item("@Edition").Value, Object) IsNot DBNull.Value Then
-              editionName = Convert.ToString(.Parameters.Item("@Edition").Value)
+              editionName = System.Convert.ToString(.Parameters.Item("@Edition").Value)
             End If
 
             Dim isLocalDB As Boolean
 
             isLocalDB = False
             If CType(.Parameters.Item("@IsLocalDB").Value, Object) IsNot DBNull.Value Then
-              isLocalDB = Convert.ToBoolean(.Parameters.Item("@IsLocalDB").Value)
+              isLocalDB = System.Convert.ToBoolean(.Parameters.Item("@IsLocalDB").Value)
             End If
 
             Dim buildClrVersionName As String
 
             buildClrVersionName = String.Empty
             If CType(.Parameters.Item("@BuildClrVersion").Value, Object) IsNot DBNull.Value Then
-              buildClrVersionName = Convert.ToString(.Parameters.Item("@BuildClrVersion").Value)
+              buildClrVersionName = System.Convert.ToString(.Parameters.Item("@BuildClrVersion").Value)
             End If
 
             Dim computerNamePhysicalNetBIOS As String
 
             computerNamePhysicalNetBIOS = String.Empty
             If CType(.Parameters.Item("@ComputerNamePhysicalNetBIOS").Value, Object) IsNot DBNull.Value Then
-              computerNamePhysicalNetBIOS = Convert.ToString(.Parameters.Item("@ComputerNamePhysicalNetBIOS").Value)
+              computerNamePhysicalNetBIOS = System.Convert.ToString(.Parameters.Item("@ComputerNamePhysicalNetBIOS").Value)
             End If
 
             Dim instanceName As String
 
             instanceName = String.Empty
             If CType(.Parameters.Item("@InstanceName").Value, Object) IsNot DBNull.Value Then
-              instanceName = Convert.ToString(.Parameters.Item("@InstanceName").Value)
+              instanceName = System.Convert.ToString(.Parameters.Item("@InstanceName").Value)
             End If
 
             Dim machineName As String
 
             machineName = String.Empty
             If CType(.Parameters.Item("@MachineName").Value, Object) IsNot DBNull.Value Then
-              machineName = Convert.ToString(.Parameters.Item("@MachineName").Value)
+              machineName = System.Convert.ToString(.Parameters.Item("@MachineName").Value)
             End If
 
             Dim hostName As String
 
             hostName = String.Empty
             If CType(.Parameters.Item("@HostName").Value, Object) IsNot DBNull.Value Then
-              hostName = Convert.ToString(.Parameters.Item("@HostName").Value)
+              hostName = System.Convert.ToString(.Parameters.Item("@HostName").Value)
             End If
 
             Dim logDriveName As String
 
             logDriveName = String.Empty
             If CType(.Parameters.Item("@LogDriveName").Value, Object) IsNot DBNull.Value Then
-              logDriveName = Convert.ToString(.Parameters.Item("@LogDriveName").Value)
+              logDriveName = System.Convert.ToString(.Parameters.Item("@LogDriveName").Value)
             End If
 
             Dim dataDriveName As String
 
             dataDriveName = String.Empty
             If CType(.Parameters.Item("@DataDriveName").Value, Object) IsNot DBNull.Value Then
-              dataDriveName = Convert.ToString(.Parameters.Item("@DataDriveName").Value)
+              dataDriveName = System.Convert.ToString(.Parameters.Item("@DataDriveName").Value)
             End If
 
             Dim logPhysicalFileName As String
 
             logPhysicalFileName = String.Empty
             If CType(.Parameters.Item("@LogPhysicalFileName").Value, Object) IsNot DBNull.Value Then
-              logPhysicalFileName = Convert.ToString(.Parameters.Item("@LogPhysicalFileName").Value)
+              logPhysicalFileName = System.Convert.ToString(.Parameters.Item("@LogPhysicalFileName").Value)
             End If
 
             Dim dataPhysicalFileName As String
 
             dataPhysicalFileName = String.Empty
             If CType(.Parameters.Item("@DataPhysicalFileName").Value, Object) IsNot DBNull.Value Then
-              dataPhysicalFileName = Convert.ToString(.Parameters.Item("@DataPhysicalFileName").Value)
+              dataPhysicalFileName = System.Convert.ToString(.Parameters.Item("@DataPhysicalFileName").Value)
             End If
 
             Dim logFileSizeInMegabytes As Int32
 
             logFileSizeInMegabytes = 0
             If CType(.Parameters.Item("@LogFileSizeInMegabytes").Value, Object) IsNot DBNull.Value Then
-              logFileSizeInMegabytes = Convert.ToInt32(.Parameters.Item("@LogFileSizeInMegabytes").Value)
+              logFileSizeInMegabytes = System.Convert.ToInt32(.Parameters.Item("@LogFileSizeInMegabytes").Value)
             End If
 
             Dim dataFileSizeInMegabytes As Int32
 
             dataFileSizeInMegabytes = 0
             If CType(.Parameters.Item("@DataFileSizeInMegabytes").Value, Object) IsNot DBNull.Value Then
-              dataFileSizeInMegabytes = Convert.ToInt32(.Parameters.Item("@DataFileSizeInMegabytes").Value)
+              dataFileSizeInMegabytes = System.Convert.ToInt32(.Parameters.Item("@DataFileSizeInMegabytes").Value)
             End If
 
             Dim logDriveFreeSpaceInMegabytes As Int32
 
             logDriveFreeSpaceInMegabytes = 0
             If CType(.Parameters.Item("@LogDriveFreeSpaceInMegabytes").Value, Object) IsNot DBNull.Value Then
-              logDriveFreeSpaceInMegabytes = Convert.ToInt32(.Parameters.Item("@LogDriveFreeSpaceInMegabytes").Value)
+              logDriveFreeSpaceInMegabytes = System.Convert.ToInt32(.Parameters.Item("@LogDriveFreeSpaceInMegabytes").Value)
             Else
               ' A NULL free-space value becomes -1 rather than 0, so consumers can tell an unknown
               ' figure from a drive that reports no free space. Every other numeric field here
@@ -198,7 +198,7 @@ Namespace Model.Providers.Database.PerfomanceTest
 
             dataDriveFreeSpaceInMegabytes = 0
             If CType(.Parameters.Item("@DataDriveFreeSpaceInMegabytes").Value, Object) IsNot DBNull.Value Then
-              dataDriveFreeSpaceInMegabytes = Convert.ToInt32(.Parameters.Item("@DataDriveFreeSpaceInMegabytes").Value)
+              dataDriveFreeSpaceInMegabytes = System.Convert.ToInt32(.Parameters.Item("@DataDriveFreeSpaceInMegabytes").Value)
             Else
               dataDriveFreeSpaceInMegabytes = -1
             End If
@@ -207,21 +207,21 @@ Namespace Model.Providers.Database.PerfomanceTest
 
             countOfDocumentVersions = 0
             If CType(.Parameters.Item("@CountOfDocumentVersions").Value, Object) IsNot DBNull.Value Then
-              countOfDocumentVersions = Convert.ToInt32(.Parameters.Item("@CountOfDocumentVersions").Value)
+              countOfDocumentVersions = System.Convert.ToInt32(.Parameters.Item("@CountOfDocumentVersions").Value)
             End If
 
             Dim countOfContacts As Int32
 
             countOfContacts = 0
             If CType(.Parameters.Item("@CountOfContacts").Value, Object) IsNot DBNull.Value Then
-              countOfContacts = Convert.ToInt32(.Parameters.Item("@CountOfContacts").Value)
+              countOfContacts = System.Convert.ToInt32(.Parameters.Item("@CountOfContacts").Value)
             End If
 
             Dim countOfUsers As Int32
 
             countOfUsers = 0
             If CType(.Parameters.Item("@CountOfUsers").Value, Object) IsNot DBNull.Value Then
-              countOfUsers = Convert.ToInt32(.Parameters.Item("@CountOfUsers").Value)
+              countOfUsers = System.Convert.ToInt32(.Parameters.Item("@CountOfUsers").Value)
               ' The stored count includes the guest session, so one is subtracted. The check keeps
               ' the result from going negative: 5 becomes 4, and 0 stays 0.
               If countOfUsers > 0 Then
@@ -234,64 +234,64 @@ Namespace Model.Providers.Database.PerfomanceTest
 
             countOfMsgDocuments = 0
             If CType(.Parameters.Item("@CountOfMsgDocuments").Value, Object) IsNot DBNull.Value Then
-              countOfMsgDocuments = Convert.ToInt32(.Parameters.Item("@CountOfMsgDocuments").Value)
+              countOfMsgDocuments = System.Convert.ToInt32(.Parameters.Item("@CountOfMsgDocuments").Value)
             End If
 
             Dim recoveryMode As String
 
             recoveryMode = String.Empty
             If CType(.Parameters.Item("@RecoveryMode").Value, Object) IsNot DBNull.Value Then
-              recoveryMode = Convert.ToString(.Parameters.Item("@RecoveryMode").Value)
+              recoveryMode = System.Convert.ToString(.Parameters.Item("@RecoveryMode").Value)
             End If
 
             Dim sizeAllDocuments As Int64
 
             sizeAllDocuments = 0
             If CType(.Parameters.Item("@SizeAllDocuments").Value, Object) IsNot DBNull.Value Then
-              sizeAllDocuments = Convert.ToInt64(.Parameters.Item("@SizeAllDocuments").Value)
+              sizeAllDocuments = System.Convert.ToInt64(.Parameters.Item("@SizeAllDocuments").Value)
             End If
 
             Dim sizeAllDocumentsDate As Date
 
-            sizeAllDocumentsDate = MIN_DATE
+            sizeAllDocumentsDate = GartaNia.Fundamentals.General.MIN_DATE
             If CType(.Parameters.Item("@SizeAllDocumentsDate").Value, Object) IsNot DBNull.Value Then
               ' A date that IsDateNearExtremDate flags is treated like NULL and leaves the value
               ' at MIN_DATE.
-              If Not IsDateNearExtremDate(Convert.ToDateTime(.Parameters.Item("@SizeAllDocumentsDate").Value)) Then
-                sizeAllDocumentsDate = Convert.ToDateTime(.Parameters.Item("@SizeAllDocumentsDate").Value)
+              If Not GartaNia.Fundamentals.General.IsDateNearExtremDate(System.Convert.ToDateTime(.Parameters.Item("@SizeAllDocumentsDate").Value)) Then
+                sizeAllDocumentsDate = System.Convert.ToDateTime(.Parameters.Item("@SizeAllDocumentsDate").Value)
               End If
             End If
             ' If the procedure returns NULL, sizeAllDocumentsConfig keeps the Int32 default of 0
             ' from its declaration.
             If CType(.Parameters.Item("@SizeAllDocumentsConfig").Value, Object) IsNot DBNull.Value Then
-              sizeAllDocumentsConfig = Convert.ToInt32(.Parameters.Item("@SizeAllDocumentsConfig").Value)
+              sizeAllDocumentsConfig = System.Convert.ToInt32(.Parameters.Item("@SizeAllDocumentsConfig").Value)
             End If
             Dim Collation As String
 
             Collation = String.Empty
             If CType(.Parameters.Item("@Collation").Value, Object) IsNot DBNull.Value Then
-              Collation = Convert.ToString(.Parameters.Item("@Collation").Value)
+              Collation = System.Convert.ToString(.Parameters.Item("@Collation").Value)
             End If
 
             Dim sqlServerBuildVersion As String
 
             sqlServerBuildVersion = String.Empty
             If CType(.Parameters.Item("@SQLServerBuildVersion").Value, Object) IsNot DBNull.Value Then
-              sqlServerBuildVersion = Convert.ToString(.Parameters.Item("@SQLServerBuildVersion").Value)
+              sqlServerBuildVersion = System.Convert.ToString(.Parameters.Item("@SQLServerBuildVersion").Value)
             End If
 
             Dim serverVersionFullInfo As String
 
             serverVersionFullInfo = String.Empty
             If CType(.Parameters.Item("@ServerVersionFullInfo").Value, Object) IsNot DBNull.Value Then
-              serverVersionFullInfo = Convert.ToString(.Parameters.Item("@ServerVersionFullInfo").Value)
+              serverVersionFullInfo = System.Convert.ToString(.Parameters.Item("@ServerVersionFullInfo").Value)
             End If
 
             Dim GartaNiaWebServerURL As String
 
             GartaNiaWebServerURL = String.Empty
             If CType(.Parameters.Item("@GartaNiaWebServerURL").Value, Object) IsNot DBNull.Value Then
-              GartaNiaWebServerURL = Convert.ToString(.Parameters.Item("@GartaNiaWebServerURL").Value)
+              GartaNiaWebServerURL = System.Convert.ToString(.Parameters.Item("@GartaNiaWebServerURL").Value)
             End If
 
             GetCurrentServerInfo = New Model.PerfomanceTest.SQLServerSystemInfo(DatabaseProvider)
@@ -324,7 +324,7 @@ Namespace Model.Providers.Database.PerfomanceTest
               .SizeAllDocuments = sizeAllDocuments
               ' The start date is always MIN_DATE here, because this method does not run the
               ' recalculation.
-              .SizeAllDocumentsStartDate = MIN_DATE
+              .SizeAllDocumentsStartDate = GartaNia.Fundamentals.General.MIN_DATE
               .SizeAllDocumentsDate = sizeAllDocumentsDate
               .SizeAllDocumentsConfig = sizeAllDocumentsConfig
               .Collation = Collation
@@ -405,7 +405,7 @@ Namespace Model.Providers.Database.PerfomanceTest
     Public Overrides Function CalculateSizeAllDocuments(initializerConfigEnum As Model.Configuration.ConfigurationEnum,
                                                         ByRef sizeAllDocuments As Int64) As Date
       Dim SQLCommand As SqlClient.SqlCommand = Nothing
-      Dim sizeAllDocumentsDate As Date = MIN_DATE
+      Dim sizeAllDocumentsDate As Date = GartaNia.Fundamentals.General.MIN_DATE
       ' Taken before the connection is opened, so the elapsed time in the debug log includes
       ' connecting.
       Dim startDate As Date = DateTime.Now
@@ -426,11 +426,11 @@ Namespace Model.Providers.Database.PerfomanceTest
           SQLCommand.ExecuteNonQuery()
 
           If CType(SQLCommand.Parameters.Item("@SizeAllDocuments").Value, Object) IsNot DBNull.Value Then
-            sizeAllDocuments = Convert.ToInt64(SQLCommand.Parameters.Item("@SizeAllDocuments").Value)
+            sizeAllDocuments = System.Convert.ToInt64(SQLCommand.Parameters.Item("@SizeAllDocuments").Value)
           End If
 
           If CType(SQLCommand.Parameters.Item("@SizeAllDocumentsDate").Value, Object) IsNot DBNull.Value Then
-            sizeAllDocumentsDate = Convert.ToDateTime(SQLCommand.Parameters.Item("@SizeAllDocumentsDate").Value)
+            sizeAllDocumentsDate = System.Convert.ToDateTime(SQLCommand.Parameters.Item("@SizeAllDocumentsDate").Value)
           End If
 
           'set break point on next line
@@ -485,7 +485,7 @@ Namespace Model.Providers.Database.PerfomanceTest
           ' This entry is written on every failure, with or without the debug file. The extra
           ' details are included only when they were gathered above.
           Model.Log.LogException.LogFromService(DatabaseProvider, exceptionTextMessage & vbCrLf & ex.ToString(), Model.Log.ExceptionType.BaseService)
-          sizeAllDocumentsDate = MIN_DATE
+          sizeAllDocumentsDate = GartaNia.Fundamentals.General.MIN_DATE
           sizeAllDocuments = 0
         Finally
           If GartaNiaConnection IsNot Nothing AndAlso

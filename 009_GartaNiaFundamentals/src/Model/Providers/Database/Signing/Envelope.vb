@@ -185,7 +185,7 @@ Namespace Model.Providers.Database.Signing
         ' A NULL output value, when the procedure never assigns @CountDeleted, counts as 0
         ' deleted.
         If Not command.Parameters("@CountDeleted").Value Is DBNull.Value Then
-          countDeleted = Convert.ToInt32(command.Parameters("@CountDeleted").Value)
+          countDeleted = System.Convert.ToInt32(command.Parameters("@CountDeleted").Value)
         End If
 
         Return countDeleted
@@ -248,18 +248,18 @@ Namespace Model.Providers.Database.Signing
       ' Dates that fail IsCorrectDBDate are not assigned, so the envelope keeps its default for
       ' that field instead of a placeholder database date. The same rule applies to every date
       ' column below.
-      If General.IsCorrectDBDate(dr.Created) Then
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.Created) Then
         objectData.Created = dr.Created
       End If
       objectData.SigningOrder = CType(dr.SigningOrder, SigningOrder)
-      If General.IsCorrectDBDate(dr.CompletedEnvelopeExpireDate) Then
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.CompletedEnvelopeExpireDate) Then
         objectData.CompletedEnvelopeExpireDate = dr.CompletedEnvelopeExpireDate
       End If
-      If General.IsCorrectDBDate(dr.SignExpireDate) Then
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.SignExpireDate) Then
         objectData.SignExpireDate = dr.SignExpireDate
       End If
       objectData.Status = CType(dr.Status, EnvelopeStatus)
-      If General.IsCorrectDBDate(dr.StatusDateTime) Then
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.StatusDateTime) Then
         objectData.StatusDateTime = dr.StatusDateTime
       End If
       objectData.StatusText = dr.StatusText
@@ -466,7 +466,7 @@ Namespace Model.Providers.Database.Signing
       ' localized "@DeletedUser" label is used instead. A CreatedBy of zero or less leaves
       ' CreatedByName unset.
       If objectData.CreatedById > 0 Then
-        Dim usrInfo As UserInformation = UserInformation.LoadById(Provider, objectData.CreatedById)
+        Dim usrInfo As GartaNia.Fundamentals.Model.Users.UserInformation = UserInformation.LoadById(Provider, objectData.CreatedById)
         If Not usrInfo Is Nothing Then
           objectData.CreatedByName = usrInfo.DisplayName
         Else
@@ -474,18 +474,18 @@ Namespace Model.Providers.Database.Signing
         End If
       End If
 
-      If General.IsCorrectDBDate(dr.Created) Then
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.Created) Then
         objectData.Created = dr.Created
       End If
       objectData.SigningOrder = CType(dr.SigningOrder, SigningOrder)
-      If General.IsCorrectDBDate(dr.CompletedEnvelopeExpireDate) Then
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.CompletedEnvelopeExpireDate) Then
         objectData.CompletedEnvelopeExpireDate = dr.CompletedEnvelopeExpireDate
       End If
-      If General.IsCorrectDBDate(dr.SignExpireDate) Then
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.SignExpireDate) Then
         objectData.SignExpireDate = dr.SignExpireDate
       End If
       objectData.Status = CType(dr.Status, EnvelopeStatus)
-      If General.IsCorrectDBDate(dr.StatusDateTime) Then
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.StatusDateTime) Then
         objectData.StatusDateTime = dr.StatusDateTime
       End If
       objectData.StatusText = dr.StatusText
@@ -696,7 +696,7 @@ Namespace Model.Providers.Database.Signing
       objectData.EnvelopeId = New Guid(dr.EnvelopeId)
       objectData.CreatedById = dr.CreatedBy
       If objectData.CreatedById > 0 Then
-        Dim usrInfo As UserInformation = UserInformation.LoadById(Provider, objectData.CreatedById)
+        Dim usrInfo As GartaNia.Fundamentals.Model.Users.UserInformation = UserInformation.LoadById(Provider, objectData.CreatedById)
         If Not usrInfo Is Nothing Then
           objectData.CreatedByName = usrInfo.DisplayName
         Else
@@ -704,18 +704,18 @@ Namespace Model.Providers.Database.Signing
         End If
       End If
 
-      If General.IsCorrectDBDate(dr.Created) Then
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.Created) Then
         objectData.Created = dr.Created
       End If
       objectData.SigningOrder = CType(dr.SigningOrder, SigningOrder)
-      If General.IsCorrectDBDate(dr.CompletedEnvelopeExpireDate) Then
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.CompletedEnvelopeExpireDate) Then
         objectData.CompletedEnvelopeExpireDate = dr.CompletedEnvelopeExpireDate
       End If
-      If General.IsCorrectDBDate(dr.SignExpireDate) Then
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.SignExpireDate) Then
         objectData.SignExpireDate = dr.SignExpireDate
       End If
       objectData.Status = CType(dr.Status, EnvelopeStatus)
-      If General.IsCorrectDBDate(dr.StatusDateTime) Then
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.StatusDateTime) Then
         objectData.StatusDateTime = dr.StatusDateTime
       End If
       objectData.StatusText = dr.StatusText
@@ -765,10 +765,10 @@ Namespace Model.Providers.Database.Signing
       Dim Connection As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
       Dim Command As New SqlClient.SqlCommand("Envelope_LoadByPeriod", Connection)
 
-      Command.Parameters.Add("@StartedDateFrom", SqlDbType.DateTime).Value = General.CorrectDateToDBDate(searchQuery.StartedDateFrom)
-      Command.Parameters.Add("@StartedDateTo", SqlDbType.DateTime).Value = General.CorrectDateToDBDate(searchQuery.StartedDateTo)
-      Command.Parameters.Add("@DeadlineDateFrom", SqlDbType.DateTime).Value = General.CorrectDateToDBDate(searchQuery.DeadlineDateFrom)
-      Command.Parameters.Add("@DeadlineDateTo", SqlDbType.DateTime).Value = General.CorrectDateToDBDate(searchQuery.DeadlineDateTo)
+      Command.Parameters.Add("@StartedDateFrom", SqlDbType.DateTime).Value = GartaNia.Fundamentals.General.CorrectDateToDBDate(searchQuery.StartedDateFrom)
+      Command.Parameters.Add("@StartedDateTo", SqlDbType.DateTime).Value = GartaNia.Fundamentals.General.CorrectDateToDBDate(searchQuery.StartedDateTo)
+      Command.Parameters.Add("@DeadlineDateFrom", SqlDbType.DateTime).Value = GartaNia.Fundamentals.General.CorrectDateToDBDate(searchQuery.DeadlineDateFrom)
+      Command.Parameters.Add("@DeadlineDateTo", SqlDbType.DateTime).Value = GartaNia.Fundamentals.General.CorrectDateToDBDate(searchQuery.DeadlineDateTo)
       ' The parameter size is 500, so SqlClient truncates a longer user id list to its first 500
       ' characters before sending it.
       Command.Parameters.Add("@CreatedByUserIdList", SqlDbType.NVarChar, 500).Value = searchQuery.SearchUserIdList
@@ -1104,25 +1104,25 @@ Namespace Model.Providers.Database.Signing
       objectData.EnvelopeId = New Guid(dr.EnvelopeId)
       objectData.CreatedById = dr.CreatedBy
       If objectData.CreatedById > 0 Then
-        Dim usrInfo As UserInformation = UserInformation.LoadById(Provider, objectData.CreatedById)
+        Dim usrInfo As GartaNia.Fundamentals.Model.Users.UserInformation = UserInformation.LoadById(Provider, objectData.CreatedById)
         If Not usrInfo Is Nothing Then
           objectData.CreatedByName = usrInfo.DisplayName
         Else
           objectData.CreatedByName = Label.GetLabel("@DeletedUser", DatabaseProvider)
         End If
       End If
-      If General.IsCorrectDBDate(dr.Created) Then
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.Created) Then
         objectData.Created = dr.Created
       End If
       objectData.SigningOrder = CType(dr.SigningOrder, SigningOrder)
-      If General.IsCorrectDBDate(dr.CompletedEnvelopeExpireDate) Then
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.CompletedEnvelopeExpireDate) Then
         objectData.CompletedEnvelopeExpireDate = dr.CompletedEnvelopeExpireDate
       End If
-      If General.IsCorrectDBDate(dr.SignExpireDate) Then
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.SignExpireDate) Then
         objectData.SignExpireDate = dr.SignExpireDate
       End If
       objectData.Status = CType(dr.Status, EnvelopeStatus)
-      If General.IsCorrectDBDate(dr.StatusDateTime) Then
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.StatusDateTime) Then
         objectData.StatusDateTime = dr.StatusDateTime
       End If
       objectData.StatusText = dr.StatusText
@@ -1309,7 +1309,7 @@ Namespace Model.Providers.Database.Signing
       objectData.EnvelopeId = New Guid(dr.EnvelopeId)
       objectData.CreatedById = dr.CreatedBy
       If objectData.CreatedById > 0 Then
-        Dim usrInfo As UserInformation = UserInformation.LoadById(Provider, objectData.CreatedById)
+        Dim usrInfo As GartaNia.Fundamentals.Model.Users.UserInformation = UserInformation.LoadById(Provider, objectData.CreatedById)
         If Not usrInfo Is Nothing Then
           objectData.CreatedByName = usrInfo.DisplayName
         Else
@@ -1317,18 +1317,18 @@ Namespace Model.Providers.Database.Signing
         End If
       End If
 
-      If General.IsCorrectDBDate(dr.Created) Then
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.Created) Then
         objectData.Created = dr.Created
       End If
       objectData.SigningOrder = CType(dr.SigningOrder, SigningOrder)
-      If General.IsCorrectDBDate(dr.CompletedEnvelopeExpireDate) Then
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.CompletedEnvelopeExpireDate) Then
         objectData.CompletedEnvelopeExpireDate = dr.CompletedEnvelopeExpireDate
       End If
-      If General.IsCorrectDBDate(dr.SignExpireDate) Then
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.SignExpireDate) Then
         objectData.SignExpireDate = dr.SignExpireDate
       End If
       objectData.Status = CType(dr.Status, EnvelopeStatus)
-      If General.IsCorrectDBDate(dr.StatusDateTime) Then
+      If GartaNia.Fundamentals.General.IsCorrectDBDate(dr.StatusDateTime) Then
         objectData.StatusDateTime = dr.StatusDateTime
       End If
       objectData.StatusText = dr.StatusText

@@ -93,7 +93,7 @@ Namespace Model.Providers.Database.WebHook
         ' The value is read only after ExecuteNonQuery, because a return value is filled in once
         ' the procedure finishes. The RETURN value of WebHook_Save is handed back to the caller as
         ' the id.
-        newId = Convert.ToInt32(cm.Parameters("@ReturnId").Value)
+        newId = System.Convert.ToInt32(cm.Parameters("@ReturnId").Value)
       Finally
         cn.Close()
         cn.Dispose()

@@ -72,7 +72,7 @@ Public Class WebHookEvent
         cm.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
         cn.Open()
         cm.ExecuteNonQuery()
-        returnId = Convert.ToInt32(cm.Parameters("@ReturnId").Value)
+        returnId = System.Convert.ToInt32(cm.Parameters("@ReturnId").Value)
       Finally
         cn.Close()
       End Try

@@ -93,7 +93,7 @@ Namespace Model.Providers.WebService.MetaForms
                     ' Every non-empty row must contain Chr(3). Otherwise properties(1) is out of
                     ' range and the call throws.
                     Dim properties As String() = rowString.Split(Chr(3))
-                    fieldItemCount.Add(properties(0), Convert.ToInt32(properties(1)))
+                    fieldItemCount.Add(properties(0), System.Convert.ToInt32(properties(1)))
                 End If
             Next
 

@@ -79,15 +79,15 @@ Public Class EnvironmentStatistics
         Dim request As New Provider.Request()
         Dim response As Provider.Response = WebServiceProvider.Execute(Job.GetLatestDateSendReport, request)
         ' MIN_DATE stands for "no report yet". Both a null reply and unparseable text map to it.
-        If response.ServerReturnedNull Then Return General.MIN_DATE
+        If response.ServerReturnedNull Then Return GartaNia.Fundamentals.General.MIN_DATE
 
-        Dim resultData As Date = General.MIN_DATE
+        Dim resultData As Date = GartaNia.Fundamentals.General.MIN_DATE
         ' Date.TryParse uses the current culture, so the reply must be in a format that culture
         ' reads.
         If Date.TryParse(response.ToString, resultData) Then
             Return resultData
         Else
-            Return General.MIN_DATE
+            Return GartaNia.Fundamentals.General.MIN_DATE
         End If
     End Function
 End Class

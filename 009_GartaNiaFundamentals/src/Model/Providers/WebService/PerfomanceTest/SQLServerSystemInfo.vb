@@ -48,13 +48,13 @@ Public Class SQLServerSystemInfo
         Dim response As Provider.Response = WebServiceProvider.Execute(Job.CalculateSizeAllDocuments, request)
         ' MIN_DATE is returned for a null reply or for text Date.TryParse cannot read in the
         ' current culture.
-        If response.ServerReturnedNull Then Return General.MIN_DATE
+        If response.ServerReturnedNull Then Return GartaNia.Fundamentals.General.MIN_DATE
 
-        Dim resultData As Date = General.MIN_DATE
+        Dim resultData As Date = GartaNia.Fundamentals.General.MIN_DATE
         If Date.TryParse(response.ToString, resultData) Then
             Return resultData
         Else
-            Return General.MIN_DATE
+            Return GartaNia.Fundamentals.General.MIN_DATE
         End If
     End Function
 End Class

@@ -23,7 +23,7 @@ Public Class AuthenticatorSession
         request.Parameters.Add("sessionKey", sessionKey)
         request.Parameters.Add("ipAddress", ipAddress)
         request.Parameters.Add("userAgent", userAgent)
-        Dim Response = WebServiceProvider.Execute(JobWebService.AuthenticatorSessionTrack, request)
+        Dim Response = WebServiceProvider.Execute(Enums.Job.AuthenticatorSessionTrack, request)
         Return Response.ToString
     End Function
     ''' <summary>
@@ -33,7 +33,7 @@ Public Class AuthenticatorSession
         Dim request = New Provider.Request
         request.Parameters.Add("userId", userId)
         request.Parameters.Add("sessionKey", sessionKey)
-        Dim Response = WebServiceProvider.Execute(JobWebService.AuthenticatorSessionGetLatestSession, request)
+        Dim Response = WebServiceProvider.Execute(Enums.Job.AuthenticatorSessionGetLatestSession, request)
         If (Response.ServerReturnedNull) Then
             Return Nothing
         Else

@@ -26,7 +26,7 @@ Public Class IPAddress
 
     Public Overrides Function LoadAll() As GartaNiaObjectList(Of Fundamentals.Model.Web.IPAddress)
         Dim Request = New Provider.Request
-        Dim Response = WebServiceProvider.Execute(JobWebService.IpAddressLoadAll, Request)
+        Dim Response = WebServiceProvider.Execute(Enums.Job.IpAddressLoadAll, Request)
 
         If (Response.ServerReturnedNull) Then
             Return Nothing
@@ -44,7 +44,7 @@ Public Class IPAddress
         Request.Parameters.Add("iPAddress", iPAddress)
         Request.Parameters.Add("blocked", blocked)
         Request.Parameters.Add("attempts", attempts)
-        WebServiceProvider.Execute(JobWebService.IpAddressSetLoginState, Request)
+        WebServiceProvider.Execute(Enums.Job.IpAddressSetLoginState, Request)
     End Sub
 
     Public Overrides Function Save(iPAddress As Fundamentals.Model.Web.IPAddress) As Integer

@@ -27,7 +27,7 @@ Public Class SmsConfirmation
         Dim Request = New Provider.Request
         Request.Parameters.Add("userId", userId)
         Request.Parameters.Add("pinCode", pinCode)
-        Dim Response = WebServiceProvider.Execute(JobWebService.SmsConfirmationLoadByPin, Request)
+        Dim Response = WebServiceProvider.Execute(Enums.Job.SmsConfirmationLoadByPin, Request)
 
         If (Response.ServerReturnedNull) Then
             Return Nothing
@@ -43,7 +43,7 @@ Public Class SmsConfirmation
         Dim Request = New Provider.Request
         Request.Parameters.Add("userId", userId)
         Request.Parameters.Add("account", account)
-        WebServiceProvider.Execute(JobWebService.SmsConfirmationDelete, Request)
+        WebServiceProvider.Execute(Enums.Job.SmsConfirmationDelete, Request)
     End Sub
 
     ''' <summary>
@@ -53,12 +53,12 @@ Public Class SmsConfirmation
     Public Overrides Function Save(smsConfirmation As Fundamentals.Model.Web.SmsConfirmation) As Integer
         Dim Request = New Provider.Request
         Request.Parameters.Add("smsConfirmation", smsConfirmation.ToXmlString)
-        Return WebServiceProvider.Execute(JobWebService.SmsConfirmationSave, Request).ToString
+        Return WebServiceProvider.Execute(Enums.Job.SmsConfirmationSave, Request).ToString
     End Function
 
     Public Overrides Function LoadAll() As GartaNiaObjectList(Of Fundamentals.Model.Web.SmsConfirmation)
         Dim Request = New Provider.Request
-        Dim Response = WebServiceProvider.Execute(JobWebService.SmsConfirmationLoadAll, Request)
+        Dim Response = WebServiceProvider.Execute(Enums.Job.SmsConfirmationLoadAll, Request)
         If (Response.ServerReturnedNull) Then
             Return Nothing
         Else
@@ -73,7 +73,7 @@ Public Class SmsConfirmation
         Dim Request = New Provider.Request
         Request.Parameters.Add("account", account)
         Request.Parameters.Add("pinCode", pinCode)
-        Dim Response = WebServiceProvider.Execute(JobWebService.SmsConfirmationLoadByPinAndAccount, Request)
+        Dim Response = WebServiceProvider.Execute(Enums.Job.SmsConfirmationLoadByPinAndAccount, Request)
 
         If (Response.ServerReturnedNull) Then
             Return Nothing

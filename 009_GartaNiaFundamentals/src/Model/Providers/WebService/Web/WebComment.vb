@@ -22,7 +22,7 @@ Public Class WebComment
     Public Overrides Function LoadById(WebCommentId As Integer) As Fundamentals.Model.Web.WebComment
         Dim Request = New Provider.Request
         Request.Parameters.Add("WebCommentId", WebCommentId)
-        Dim Response = WebServiceProvider.Execute(JobWebService.WebCommentLoadById, Request)
+        Dim Response = WebServiceProvider.Execute(Enums.Job.WebCommentLoadById, Request)
         If (Response.ServerReturnedNull) Then
             Return Nothing
         Else
@@ -37,7 +37,7 @@ Public Class WebComment
     Public Overrides Function LoadAll(webSiteId As Integer) As GartaNiaObjectList(Of Fundamentals.Model.Web.WebComment)
         Dim Request = New Provider.Request
         Request.Parameters.Add("WebSiteId", webSiteId)
-        Dim Response = WebServiceProvider.Execute(JobWebService.WebCommentLoadAll, Request)
+        Dim Response = WebServiceProvider.Execute(Enums.Job.WebCommentLoadAll, Request)
         If (Response.ServerReturnedNull) Then
             Return Nothing
         Else
@@ -48,7 +48,7 @@ Public Class WebComment
     Public Overrides Sub Delete(WebCommentId As Integer)
         Dim Request = New Provider.Request
         Request.Parameters.Add("WebCommentId", WebCommentId)
-        WebServiceProvider.Execute(JobWebService.WebCommentDelete, Request)
+        WebServiceProvider.Execute(Enums.Job.WebCommentDelete, Request)
     End Sub
 
     ''' <summary>
@@ -59,7 +59,7 @@ Public Class WebComment
         Dim Request = New Provider.Request
         Request.Parameters.Add("WebComment", webComment.ToXmlString)
         Request.Parameters.Add("SkipLastEdited", skipLastEdited)
-        Return WebServiceProvider.Execute(JobWebService.WebCommentSave, Request).ToString
+        Return WebServiceProvider.Execute(Enums.Job.WebCommentSave, Request).ToString
     End Function
 
     ''' <summary>
@@ -69,7 +69,7 @@ Public Class WebComment
         Dim Request = New Provider.Request
         Request.Parameters.Add("WebCommentParentId", webCommentParentId)
         Request.Parameters.Add("WebCommentParentType", webCommentParentType)
-        Dim Response = WebServiceProvider.Execute(JobWebService.WebCommentLoadBranchById, Request)
+        Dim Response = WebServiceProvider.Execute(Enums.Job.WebCommentLoadBranchById, Request)
         If (Response.ServerReturnedNull) Then
             Return Nothing
         Else
@@ -86,7 +86,7 @@ Public Class WebComment
         Request.Parameters.Add("ParentIds", parentIds)
         Request.Parameters.Add("ParentType", parentType)
         Request.Parameters.Add("WebCommentCountToLoad", webCommentCountToLoad)
-        Dim Response = WebServiceProvider.Execute(JobWebService.WebCommentLoadBranchByIds, Request)
+        Dim Response = WebServiceProvider.Execute(Enums.Job.WebCommentLoadBranchByIds, Request)
         If (Response.ServerReturnedNull) Then
             Return Nothing
         Else
@@ -102,7 +102,7 @@ Public Class WebComment
         Dim Request = New Provider.Request
         Request.Parameters.Add("ParentId", parentId)
         Request.Parameters.Add("ParentType", parentType)
-        Dim Response = WebServiceProvider.Execute(JobWebService.WebCommentLoadByParentId, Request)
+        Dim Response = WebServiceProvider.Execute(Enums.Job.WebCommentLoadByParentId, Request)
         If (Response.ServerReturnedNull) Then
             Return Nothing
         Else
@@ -116,7 +116,7 @@ Public Class WebComment
     Public Overrides Function LoadByUrl(url As String) As Fundamentals.Model.Web.WebComment
         Dim request = New Provider.Request
         request.Parameters.Add("url", url)
-        Dim Response = WebServiceProvider.Execute(JobWebService.WebCommentLoadByUrl, request)
+        Dim Response = WebServiceProvider.Execute(Enums.Job.WebCommentLoadByUrl, request)
 
         If (Response.ServerReturnedNull) Then
             Return Nothing
@@ -133,7 +133,7 @@ Public Class WebComment
         Dim request = New Provider.Request
         request.Parameters.Add("id", id)
         request.Parameters.Add("url", url)
-        Dim Response = WebServiceProvider.Execute(JobWebService.WebCommentCheckUrl, request)
+        Dim Response = WebServiceProvider.Execute(Enums.Job.WebCommentCheckUrl, request)
 
         If (Response.ServerReturnedNull) Then
             Return Nothing

@@ -25,7 +25,7 @@ Namespace Model.Providers.WebService.Web
         ''' This is a typed view of the base provider. CType throws InvalidCastException if the base
         ''' holds a provider of any other type.
         ''' </summary>
-        Public ReadOnly Property WebServiceProvider() As GartaNia.Fundamentals.Model.Provider
+        Public ReadOnly Property WebServiceProvider() As GartaNia.Fundamentals.Model.Providers.WebService.Provider
             Get
                 Return CType(MyBase.Provider, GartaNia.Fundamentals.Model.Provider)
             End Get

@@ -17,7 +17,7 @@ Namespace Model.Providers.WebService.Web
 
 #Region " Properties "
 
-        Public ReadOnly Property WebServiceProvider() As GartaNia.Fundamentals.Model.Provider
+        Public ReadOnly Property WebServiceProvider() As GartaNia.Fundamentals.Model.Providers.WebService.Provider
             Get
                 Return CType(MyBase.Provider, GartaNia.Fundamentals.Model.Provider)
             End Get

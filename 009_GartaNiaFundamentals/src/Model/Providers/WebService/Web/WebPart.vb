@@ -48,10 +48,10 @@ Namespace Model.Providers.WebService.Web
         ''' <returns>A web part object.</returns>
         Public Overrides Function LoadById(WebPartId As Integer) As Model.Web.WebPart
 
-            Dim request As Fundamentals.Model.Provider.Request = New Fundamentals.Model.Provider.Request()
+            Dim request As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request = New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request()
             request.Parameters.Add("WebPartId", WebPartId)
             ' Nothing here catches errors, so any exception thrown by Execute reaches the caller.
-            Dim response As Fundamentals.Model.Provider.Response = WebServiceProvider.Execute(Job.LoadWebPartById, request)
+            Dim response As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Response = WebServiceProvider.Execute(Job.LoadWebPartById, request)
 
             ' When the server sends back null, callers get Nothing instead of a web part and must
             ' check for it.
@@ -71,8 +71,8 @@ Namespace Model.Providers.WebService.Web
         ''' <returns>A list of web parts.</returns>
         Public Overrides Function LoadAll() As Model.GartaNiaObjectList(Of Model.Web.WebPart)
 
-            Dim request As Fundamentals.Model.Provider.Request = New Fundamentals.Model.Provider.Request()
-            Dim response As Fundamentals.Model.Provider.Response = WebServiceProvider.Execute(Job.LoadAllWebParts, request)
+            Dim request As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request = New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request()
+            Dim response As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Response = WebServiceProvider.Execute(Job.LoadAllWebParts, request)
 
             ' A null reply gives Nothing, not an empty list, so callers must test for Nothing
             ' before looping.
@@ -92,12 +92,12 @@ Namespace Model.Providers.WebService.Web
         ''' <returns>A list of web parts.</returns>
         Public Overrides Function LoadByWebSiteId(webSiteId As Integer, published As Boolean) As Model.GartaNiaObjectList(Of Model.Web.WebPart)
 
-            Dim request As Fundamentals.Model.Provider.Request = New Fundamentals.Model.Provider.Request()
+            Dim request As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request = New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request()
             request.Parameters.Add("WebSiteId", webSiteId)
             ' Per the doc comment, True loads only published web parts and False loads all of
             ' them, not only unpublished ones.
             request.Parameters.Add("Published", published)
-            Dim response As Fundamentals.Model.Provider.Response = WebServiceProvider.Execute(Job.LoadAllWebPartsByWebSiteId, request)
+            Dim response As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Response = WebServiceProvider.Execute(Job.LoadAllWebPartsByWebSiteId, request)
 
             If response.ServerReturnedNull Then
                 Return Nothing
@@ -114,9 +114,9 @@ Namespace Model.Providers.WebService.Web
         ''' <returns>A list of web parts.</returns>
         Public Overrides Function LoadByParentId(parentId As Integer) As Model.GartaNiaObjectList(Of Model.Web.WebPart)
 
-            Dim request As Fundamentals.Model.Provider.Request = New Fundamentals.Model.Provider.Request()
+            Dim request As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request = New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request()
             request.Parameters.Add("ParentId", parentId)
-            Dim response As Fundamentals.Model.Provider.Response = WebServiceProvider.Execute(Job.LoadAllWebPartsByParentId, request)
+            Dim response As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Response = WebServiceProvider.Execute(Job.LoadAllWebPartsByParentId, request)
 
             If response.ServerReturnedNull Then
                 Return Nothing
@@ -135,11 +135,11 @@ Namespace Model.Providers.WebService.Web
         ''' <returns>A list of web parts.</returns>
         Public Overrides Function LoadByZoneName(zoneName As String, webSiteId As Integer, published As Boolean) As Model.GartaNiaObjectList(Of Model.Web.WebPart)
 
-            Dim request As Fundamentals.Model.Provider.Request = New Fundamentals.Model.Provider.Request()
+            Dim request As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request = New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request()
             request.Parameters.Add("ZoneName", zoneName)
             request.Parameters.Add("Published", published)
             request.Parameters.Add("WebSiteId", webSiteId)
-            Dim response As Fundamentals.Model.Provider.Response = WebServiceProvider.Execute(Job.LoadAllWebPartsByZoneName, request)
+            Dim response As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Response = WebServiceProvider.Execute(Job.LoadAllWebPartsByZoneName, request)
 
             If response.ServerReturnedNull Then
                 Return Nothing
@@ -155,7 +155,7 @@ Namespace Model.Providers.WebService.Web
         ''' <param name="WebPartId">The web part id.</param>
         Public Overrides Sub Delete(WebPartId As Integer)
 
-            Dim request As Fundamentals.Model.Provider.Request = New Fundamentals.Model.Provider.Request()
+            Dim request As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request = New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request()
             request.Parameters.Add("WebPartId", WebPartId)
             ' The reply is ignored; this method returns nothing whatever the service sends back.
             WebServiceProvider.Execute(Job.DeleteWebPart, request)
@@ -169,11 +169,11 @@ Namespace Model.Providers.WebService.Web
         ''' <returns>The web part id.</returns>
         Public Overrides Function Save(WebPart As Model.Web.WebPart) As Integer
 
-            Dim request As Fundamentals.Model.Provider.Request = New Fundamentals.Model.Provider.Request()
+            Dim request As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request = New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request()
             ' The whole web part travels as its XML string, so any field the XML form leaves out
             ' is not saved.
             request.Parameters.Add("WebPart", WebPart.ToXmlString())
-            Dim response As Fundamentals.Model.Provider.Response = WebServiceProvider.Execute(Job.SaveWebPart, request)
+            Dim response As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Response = WebServiceProvider.Execute(Job.SaveWebPart, request)
 
             ' The reply text is converted with CType, so "17" gives 17. Text that is not a number
             ' raises InvalidCastException.
@@ -187,7 +187,7 @@ Namespace Model.Providers.WebService.Web
         ''' <param name="WebPart">The web part.</param>
         Public Overrides Sub SavePublishedWebPartProperties(WebPart As Model.Web.WebPart)
 
-            Dim request As Fundamentals.Model.Provider.Request = New Fundamentals.Model.Provider.Request()
+            Dim request As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request = New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request()
             request.Parameters.Add("WebPart", WebPart.ToXmlString())
             WebServiceProvider.Execute(Job.SavePublishedWebPartProperties, request)
 
@@ -199,7 +199,7 @@ Namespace Model.Providers.WebService.Web
         ''' <param name="WebPartsData">The web part position data.</param>
         Public Overrides Sub SaveWebPartsPosition(WebPartsData As String)
 
-            Dim request As Fundamentals.Model.Provider.Request = New Fundamentals.Model.Provider.Request()
+            Dim request As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request = New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request()
             ' WebPartsData is passed through unchanged, so its format must be the one the
             ' SaveWebPartsPosition job reads.
             request.Parameters.Add("WebPartsData", WebPartsData)
@@ -213,7 +213,7 @@ Namespace Model.Providers.WebService.Web
         ''' <param name="webPartId">The web part id.</param>
         Public Overrides Sub BringToFront(webPartId As Integer)
 
-            Dim request As Fundamentals.Model.Provider.Request = New Fundamentals.Model.Provider.Request()
+            Dim request As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request = New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request()
             request.Parameters.Add("WebPartId", webPartId)
             ' Only the id is sent; no stacking value is computed on this side.
             WebServiceProvider.Execute(Job.BringWebPartToFront, request)
@@ -228,7 +228,7 @@ Namespace Model.Providers.WebService.Web
         ''' <param name="userId">The user id.</param>
         Public Overrides Sub CopyWebPartsFromPageToPage(fromWebSiteId As Integer, toWebSiteId As Integer, userId As Integer)
 
-            Dim request As Fundamentals.Model.Provider.Request = New Fundamentals.Model.Provider.Request()
+            Dim request As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request = New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request()
             ' The doc comment says pages, but these ids are sent as web site ids to the
             ' web-site-to-web-site copy job.
             request.Parameters.Add("FromWebSiteId", fromWebSiteId)
@@ -244,7 +244,7 @@ Namespace Model.Providers.WebService.Web
         ''' <param name="webPartId">The web part id.</param>
         Public Overrides Sub SendToBack(webPartId As Integer)
 
-            Dim request As Fundamentals.Model.Provider.Request = New Fundamentals.Model.Provider.Request()
+            Dim request As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request = New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request()
             request.Parameters.Add("WebPartId", webPartId)
             ' As with BringToFront, only the id is sent and the reply is ignored.
             WebServiceProvider.Execute(Job.SendWebPartToBack, request)

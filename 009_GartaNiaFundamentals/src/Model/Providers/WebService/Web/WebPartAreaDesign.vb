@@ -45,9 +45,9 @@ Namespace Model.Providers.WebService.Web
         ''' <returns>A web part area design instance.</returns>
         Public Overrides Function LoadById(WebPartAreaDesignId As Integer) As Model.Web.WebPartAreaDesign
 
-            Dim request As Fundamentals.Model.Provider.Request = New Fundamentals.Model.Provider.Request()
+            Dim request As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request = New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request()
             request.Parameters.Add("WebPartAreaDesignId", WebPartAreaDesignId)
-            Dim response As Fundamentals.Model.Provider.Response = WebServiceProvider.Execute(Job.LoadWebPartAreaDesignById, request)
+            Dim response As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Response = WebServiceProvider.Execute(Job.LoadWebPartAreaDesignById, request)
 
             ' A null reply returns Nothing, so callers must check before using the design.
             If response.ServerReturnedNull Then
@@ -64,8 +64,8 @@ Namespace Model.Providers.WebService.Web
         ''' <returns>A list of web part area designs.</returns>
         Public Overrides Function LoadAll() As Model.GartaNiaObjectList(Of Model.Web.WebPartAreaDesign)
 
-            Dim request As Fundamentals.Model.Provider.Request = New Fundamentals.Model.Provider.Request()
-            Dim response As Fundamentals.Model.Provider.Response = WebServiceProvider.Execute(Job.LoadAllWebPartAreaDesign, request)
+            Dim request As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request = New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request()
+            Dim response As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Response = WebServiceProvider.Execute(Job.LoadAllWebPartAreaDesign, request)
 
             ' A null reply gives Nothing rather than an empty list.
             If response.ServerReturnedNull Then
@@ -82,7 +82,7 @@ Namespace Model.Providers.WebService.Web
         ''' <param name="WebPartAreaDesignId">The web part area design id.</param>
         Public Overrides Sub Delete(WebPartAreaDesignId As Integer)
 
-            Dim request As Fundamentals.Model.Provider.Request = New Fundamentals.Model.Provider.Request()
+            Dim request As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request = New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request()
             request.Parameters.Add("WebPartAreaDesignId", WebPartAreaDesignId)
             ' The reply is ignored, so this method gives no sign of whether anything was removed.
             WebServiceProvider.Execute(Job.DeleteWebPartAreaDesign, request)
@@ -96,9 +96,9 @@ Namespace Model.Providers.WebService.Web
         ''' <returns>The web part area design id.</returns>
         Public Overrides Function Save(WebPartAreaDesign As Model.Web.WebPartAreaDesign) As Integer
 
-            Dim request As Fundamentals.Model.Provider.Request = New Fundamentals.Model.Provider.Request()
+            Dim request As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request = New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request()
             request.Parameters.Add("WebPartAreaDesign", WebPartAreaDesign.ToXmlString())
-            Dim response As Fundamentals.Model.Provider.Response = WebServiceProvider.Execute(Job.SaveWebPartAreaDesign, request)
+            Dim response As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Response = WebServiceProvider.Execute(Job.SaveWebPartAreaDesign, request)
 
             ' CType turns the reply text into the id, so "8" gives 8. Non-numeric text raises
             ' InvalidCastException.
@@ -114,11 +114,11 @@ Namespace Model.Providers.WebService.Web
         ''' <returns>A list of web part area designs.</returns>
         Public Overrides Function LoadByParentId(parentId As Integer, parentType As Integer) As Model.GartaNiaObjectList(Of Model.Web.WebPartAreaDesign)
 
-            Dim request As Fundamentals.Model.Provider.Request = New Fundamentals.Model.Provider.Request()
+            Dim request As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request = New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request()
             request.Parameters.Add("ParentId", parentId)
             ' ParentType is a plain Integer with no enum check, so any value is sent as given.
             request.Parameters.Add("ParentType", parentType)
-            Dim response As Fundamentals.Model.Provider.Response = WebServiceProvider.Execute(Job.WebLoadWebPartAreaDesignByParentId, request)
+            Dim response As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Response = WebServiceProvider.Execute(Job.WebLoadWebPartAreaDesignByParentId, request)
 
             If response.ServerReturnedNull Then
                 Return Nothing

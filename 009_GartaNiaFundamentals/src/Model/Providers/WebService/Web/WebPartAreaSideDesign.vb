@@ -45,9 +45,9 @@ Namespace Model.Providers.WebService.Web
         ''' <returns>A web part area side design instance.</returns>
         Public Overrides Function LoadById(WebPartAreaSideDesignId As Integer) As Model.Web.WebPartAreaSideDesign
 
-            Dim request As Fundamentals.Model.Provider.Request = New Fundamentals.Model.Provider.Request()
+            Dim request As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request = New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request()
             request.Parameters.Add("WebPartAreaSideDesignId", WebPartAreaSideDesignId)
-            Dim response As Fundamentals.Model.Provider.Response = WebServiceProvider.Execute(Job.LoadWebPartAreaSideDesignById, request)
+            Dim response As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Response = WebServiceProvider.Execute(Job.LoadWebPartAreaSideDesignById, request)
 
             ' A null reply returns Nothing, so callers must check before using the side design.
             If response.ServerReturnedNull Then
@@ -64,8 +64,8 @@ Namespace Model.Providers.WebService.Web
         ''' <returns>A list of web part area side designs.</returns>
         Public Overrides Function LoadAll() As Model.GartaNiaObjectList(Of Model.Web.WebPartAreaSideDesign)
 
-            Dim request As Fundamentals.Model.Provider.Request = New Fundamentals.Model.Provider.Request()
-            Dim response As Fundamentals.Model.Provider.Response = WebServiceProvider.Execute(Job.LoadAllWebPartAreaSideDesign, request)
+            Dim request As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request = New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request()
+            Dim response As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Response = WebServiceProvider.Execute(Job.LoadAllWebPartAreaSideDesign, request)
 
             ' A null reply gives Nothing rather than an empty list.
             If response.ServerReturnedNull Then
@@ -82,7 +82,7 @@ Namespace Model.Providers.WebService.Web
         ''' <param name="WebPartAreaSideDesignId">The web part area side design id.</param>
         Public Overrides Sub Delete(WebPartAreaSideDesignId As Integer)
 
-            Dim request As Fundamentals.Model.Provider.Request = New Fundamentals.Model.Provider.Request()
+            Dim request As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request = New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request()
             request.Parameters.Add("WebPartAreaSideDesignId", WebPartAreaSideDesignId)
             ' The reply is ignored, so this method gives no sign of whether anything was removed.
             WebServiceProvider.Execute(Job.DeleteWebPartAreaSideDesign, request)
@@ -96,9 +96,9 @@ Namespace Model.Providers.WebService.Web
         ''' <returns>The web part area side design id.</returns>
         Public Overrides Function Save(WebPartAreaSideDesign As Model.Web.WebPartAreaSideDesign) As Integer
 
-            Dim request As Fundamentals.Model.Provider.Request = New Fundamentals.Model.Provider.Request()
+            Dim request As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request = New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request()
             request.Parameters.Add("WebPartAreaSideDesign", WebPartAreaSideDesign.ToXmlString())
-            Dim response As Fundamentals.Model.Provider.Response = WebServiceProvider.Execute(Job.SaveWebPartAreaSideDesign, request)
+            Dim response As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Response = WebServiceProvider.Execute(Job.SaveWebPartAreaSideDesign, request)
 
             ' CType turns the reply text into the id, so "5" gives 5. Non-numeric text raises
             ' InvalidCastException.
@@ -113,10 +113,10 @@ Namespace Model.Providers.WebService.Web
         ''' <returns>The web part area side design list.</returns>
         Public Overrides Function LoadByWebPartAreaDesignId(webPartAreaDesignId As Integer) As Model.GartaNiaObjectList(Of Model.Web.WebPartAreaSideDesign)
 
-            Dim request As Fundamentals.Model.Provider.Request = New Fundamentals.Model.Provider.Request()
+            Dim request As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request = New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request()
             ' Side designs are looked up through the id of their area design, not their own id.
             request.Parameters.Add("WebPartAreaDesignId", webPartAreaDesignId)
-            Dim response As Fundamentals.Model.Provider.Response = WebServiceProvider.Execute(Job.LoadWebPartAreaSideDesignByWebPartAreaDesignId, request)
+            Dim response As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Response = WebServiceProvider.Execute(Job.LoadWebPartAreaSideDesignByWebPartAreaDesignId, request)
 
             ' A null reply gives Nothing rather than an empty list, so callers must check before
             ' looping.

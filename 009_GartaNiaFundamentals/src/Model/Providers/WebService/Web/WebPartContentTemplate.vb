@@ -46,12 +46,12 @@ Namespace Model.Providers.WebService.Web
         ''' <returns>A web part content template instance.</returns>
         Public Overrides Function LoadById(webPartContentTemplateId As Integer, checkInUse As Boolean) As Model.Web.WebPartContentTemplate
 
-            Dim request As Fundamentals.Model.Provider.Request = New Fundamentals.Model.Provider.Request()
+            Dim request As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request = New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request()
             request.Parameters.Add("WebPartContentTemplateId", webPartContentTemplateId)
             ' CheckInUse is sent along with the id, so the same id can give a different reply
             ' depending on this flag.
             request.Parameters.Add("CheckInUse", checkInUse)
-            Dim response As Fundamentals.Model.Provider.Response = WebServiceProvider.Execute(Job.LoadWebPartContentTemplateById, request)
+            Dim response As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Response = WebServiceProvider.Execute(Job.LoadWebPartContentTemplateById, request)
 
             If response.ServerReturnedNull Then
                 Return Nothing
@@ -69,12 +69,12 @@ Namespace Model.Providers.WebService.Web
         ''' <returns>A web part content template instance.</returns>
         Public Overrides Function LoadByName(name As String, type As Model.Web.WebPartContentTemplateType) As Model.Web.WebPartContentTemplate
 
-            Dim request As Fundamentals.Model.Provider.Request = New Fundamentals.Model.Provider.Request()
+            Dim request As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request = New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request()
             request.Parameters.Add("Name", name)
             ' The enum is sent as its integer value, so a member whose value is 2 goes over as 2.
             ' Renumbering the enum changes what the service receives.
             request.Parameters.Add("Type", CInt(type))
-            Dim response As Fundamentals.Model.Provider.Response = WebServiceProvider.Execute(Job.LoadWebPartContentTemplateByName, request)
+            Dim response As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Response = WebServiceProvider.Execute(Job.LoadWebPartContentTemplateByName, request)
 
             If response.ServerReturnedNull Then
                 Return Nothing
@@ -90,8 +90,8 @@ Namespace Model.Providers.WebService.Web
         ''' <returns>A list of web part content templates.</returns>
         Public Overrides Function LoadAll() As Model.GartaNiaObjectList(Of Model.Web.WebPartContentTemplate)
 
-            Dim request As Fundamentals.Model.Provider.Request = New Fundamentals.Model.Provider.Request()
-            Dim response As Fundamentals.Model.Provider.Response = WebServiceProvider.Execute(Job.LoadAllWebPartContentTemplates, request)
+            Dim request As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request = New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request()
+            Dim response As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Response = WebServiceProvider.Execute(Job.LoadAllWebPartContentTemplates, request)
 
             ' A null reply gives Nothing rather than an empty list.
             If response.ServerReturnedNull Then
@@ -109,11 +109,11 @@ Namespace Model.Providers.WebService.Web
         ''' <returns>A list of web part content templates.</returns>
         Public Overrides Function LoadByType(type As Integer) As Model.GartaNiaObjectList(Of Model.Web.WebPartContentTemplate)
 
-            Dim request As Fundamentals.Model.Provider.Request = New Fundamentals.Model.Provider.Request()
+            Dim request As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request = New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request()
             ' This job receives the key in lower case ("type"), unlike the capitalised keys sent
             ' by the other jobs in this class.
             request.Parameters.Add("type", type)
-            Dim response As Fundamentals.Model.Provider.Response = WebServiceProvider.Execute(Job.LoadAllWebPartContentTemplatesByType, request)
+            Dim response As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Response = WebServiceProvider.Execute(Job.LoadAllWebPartContentTemplatesByType, request)
 
             If response.ServerReturnedNull Then
                 Return Nothing
@@ -129,7 +129,7 @@ Namespace Model.Providers.WebService.Web
         ''' <param name="webPartContentTemplateId">The web part content template id.</param>
         Public Overrides Sub Delete(webPartContentTemplateId As Integer)
 
-            Dim request As Fundamentals.Model.Provider.Request = New Fundamentals.Model.Provider.Request()
+            Dim request As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request = New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request()
             request.Parameters.Add("WebPartContentTemplateId", webPartContentTemplateId)
             ' The reply is ignored, so this method gives no sign of whether anything was removed.
             WebServiceProvider.Execute(Job.DeleteWebPartContentTemplate, request)
@@ -143,9 +143,9 @@ Namespace Model.Providers.WebService.Web
         ''' <returns>The web part content template id.</returns>
         Public Overrides Function Save(webPartContentTemplate As Model.Web.WebPartContentTemplate) As Integer
 
-            Dim request As Fundamentals.Model.Provider.Request = New Fundamentals.Model.Provider.Request()
+            Dim request As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request = New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request()
             request.Parameters.Add("WebPartContentTemplate", webPartContentTemplate.ToXmlString())
-            Dim response As Fundamentals.Model.Provider.Response = WebServiceProvider.Execute(Job.SaveWebPartContentTemplate, request)
+            Dim response As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Response = WebServiceProvider.Execute(Job.SaveWebPartContentTemplate, request)
 
             ' CType turns the reply text into the id, so "12" gives 12. Non-numeric text raises
             ' InvalidCastException.
@@ -161,12 +161,12 @@ Namespace Model.Providers.WebService.Web
         ''' <returns>True or false.</returns>
         Public Overrides Function CheckName(webPartContentTemplateId As Integer, name As String) As Boolean
 
-            Dim request As Fundamentals.Model.Provider.Request = New Fundamentals.Model.Provider.Request()
+            Dim request As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request = New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request()
             ' This job receives lower-case keys ("webPartContentTemplateId", "name"), which differ
             ' in casing from LoadById.
             request.Parameters.Add("webPartContentTemplateId", webPartContentTemplateId)
             request.Parameters.Add("name", name)
-            Dim response As Fundamentals.Model.Provider.Response = WebServiceProvider.Execute(Job.CheckWebPartContentTemplateName, request)
+            Dim response As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Response = WebServiceProvider.Execute(Job.CheckWebPartContentTemplateName, request)
 
             ' A null reply yields False, the same result as a negative answer from the service.
             If response.ServerReturnedNull Then

@@ -46,12 +46,12 @@ Namespace Model.Providers.WebService.Web
         ''' <returns>True or false.</returns>
         Public Overrides Function CheckName(id As Integer, name As String) As Boolean
 
-            Dim request As Fundamentals.Model.Provider.Request = New Fundamentals.Model.Provider.Request()
+            Dim request As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request = New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request()
             ' The id to leave out of the uniqueness check goes under the plain key "id", not
             ' "WebPartDesignId".
             request.Parameters.Add("id", id)
             request.Parameters.Add("name", name)
-            Dim response As Fundamentals.Model.Provider.Response = WebServiceProvider.Execute(Job.CheckWebPartDesignName, request)
+            Dim response As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Response = WebServiceProvider.Execute(Job.CheckWebPartDesignName, request)
 
             ' A null reply yields False, the same result as a negative answer.
             If response.ServerReturnedNull Then
@@ -72,9 +72,9 @@ Namespace Model.Providers.WebService.Web
         ''' <returns>A web part design instance.</returns>
         Public Overrides Function LoadById(WebPartDesignId As Integer) As Model.Web.WebPartDesign
 
-            Dim request As Fundamentals.Model.Provider.Request = New Fundamentals.Model.Provider.Request()
+            Dim request As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request = New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request()
             request.Parameters.Add("WebPartDesignId", WebPartDesignId)
-            Dim response As Fundamentals.Model.Provider.Response = WebServiceProvider.Execute(Job.LoadWebPartDesignById, request)
+            Dim response As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Response = WebServiceProvider.Execute(Job.LoadWebPartDesignById, request)
 
             ' A null reply returns Nothing, so callers must check before using the design.
             If response.ServerReturnedNull Then
@@ -91,8 +91,8 @@ Namespace Model.Providers.WebService.Web
         ''' <returns>A list of web part designs.</returns>
         Public Overrides Function LoadAll() As Model.GartaNiaObjectList(Of Model.Web.WebPartDesign)
 
-            Dim request As Fundamentals.Model.Provider.Request = New Fundamentals.Model.Provider.Request()
-            Dim response As Fundamentals.Model.Provider.Response = WebServiceProvider.Execute(Job.LoadAllWebPartDesign, request)
+            Dim request As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request = New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request()
+            Dim response As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Response = WebServiceProvider.Execute(Job.LoadAllWebPartDesign, request)
 
             ' A null reply gives Nothing rather than an empty list.
             If response.ServerReturnedNull Then
@@ -109,7 +109,7 @@ Namespace Model.Providers.WebService.Web
         ''' <param name="WebPartDesignId">The web part design id.</param>
         Public Overrides Sub Delete(WebPartDesignId As Integer)
 
-            Dim request As Fundamentals.Model.Provider.Request = New Fundamentals.Model.Provider.Request()
+            Dim request As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request = New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request()
             request.Parameters.Add("WebPartDesignId", WebPartDesignId)
             WebServiceProvider.Execute(Job.DeleteWebPartDesign, request)
 
@@ -122,9 +122,9 @@ Namespace Model.Providers.WebService.Web
         ''' <returns>The web part design id.</returns>
         Public Overrides Function Save(WebPartDesign As Model.Web.WebPartDesign) As Integer
 
-            Dim request As Fundamentals.Model.Provider.Request = New Fundamentals.Model.Provider.Request()
+            Dim request As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request = New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request()
             request.Parameters.Add("WebPartDesign", WebPartDesign.ToXmlString())
-            Dim response As Fundamentals.Model.Provider.Response = WebServiceProvider.Execute(Job.SaveWebPartDesign, request)
+            Dim response As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Response = WebServiceProvider.Execute(Job.SaveWebPartDesign, request)
 
             ' CType turns the reply text into the id, so "3" gives 3. Non-numeric text raises
             ' InvalidCastException.

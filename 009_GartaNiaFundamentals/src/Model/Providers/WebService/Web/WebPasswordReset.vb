@@ -45,11 +45,11 @@ Namespace Model.Providers.WebService.Web
         ''' <returns>A WebPasswordReset instance.</returns>
         Public Overrides Function LoadById(webPasswordResetId As Integer) As Model.Web.WebPasswordReset
 
-            Dim request As Fundamentals.Model.Provider.Request = New Fundamentals.Model.Provider.Request()
+            Dim request As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request = New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request()
             ' The keys for this job start in lower case ("webPasswordResetId"), and the service
             ' receives them as written.
             request.Parameters.Add("webPasswordResetId", webPasswordResetId)
-            Dim response As Fundamentals.Model.Provider.Response = WebServiceProvider.Execute(Job.LoadWebPasswordResetById, request)
+            Dim response As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Response = WebServiceProvider.Execute(Job.LoadWebPasswordResetById, request)
 
             If response.ServerReturnedNull Then
                 Return Nothing
@@ -66,10 +66,10 @@ Namespace Model.Providers.WebService.Web
         ''' <returns>A WebPasswordReset instance.</returns>
         Public Overrides Function LoadByToken(token As String) As Model.Web.WebPasswordReset
 
-            Dim request As Fundamentals.Model.Provider.Request = New Fundamentals.Model.Provider.Request()
+            Dim request As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request = New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request()
             ' The token is sent exactly as given, with no trimming or encoding on this side.
             request.Parameters.Add("token", token)
-            Dim response As Fundamentals.Model.Provider.Response = WebServiceProvider.Execute(Job.LoadWebPasswordResetByToken, request)
+            Dim response As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Response = WebServiceProvider.Execute(Job.LoadWebPasswordResetByToken, request)
 
             ' When no reset matches the token, a null reply comes back as Nothing, so callers must
             ' check it before reading the reset.
@@ -87,8 +87,8 @@ Namespace Model.Providers.WebService.Web
         ''' <returns>A list of WebPasswordResets.</returns>
         Public Overrides Function LoadAll() As Model.GartaNiaObjectList(Of Model.Web.WebPasswordReset)
 
-            Dim request As Fundamentals.Model.Provider.Request = New Fundamentals.Model.Provider.Request()
-            Dim response As Fundamentals.Model.Provider.Response = WebServiceProvider.Execute(Job.LoadAllWebPasswordResets, request)
+            Dim request As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request = New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request()
+            Dim response As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Response = WebServiceProvider.Execute(Job.LoadAllWebPasswordResets, request)
 
             ' A null reply gives Nothing rather than an empty list.
             If response.ServerReturnedNull Then
@@ -105,7 +105,7 @@ Namespace Model.Providers.WebService.Web
         ''' <param name="webPasswordResetId">The id of the WebPasswordReset to delete.</param>
         Public Overrides Sub Delete(webPasswordResetId As Integer)
 
-            Dim request As Fundamentals.Model.Provider.Request = New Fundamentals.Model.Provider.Request()
+            Dim request As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request = New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request()
             request.Parameters.Add("webPasswordResetId", webPasswordResetId)
             WebServiceProvider.Execute(Job.DeleteWebPasswordReset, request)
 
@@ -118,10 +118,10 @@ Namespace Model.Providers.WebService.Web
         ''' <returns>The id of the WebPasswordReset that has been saved.</returns>
         Public Overrides Function Save(webPasswordReset As Model.Web.WebPasswordReset) As Integer
 
-            Dim request As Fundamentals.Model.Provider.Request = New Fundamentals.Model.Provider.Request()
+            Dim request As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request = New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request()
             ' The reset goes over as its XML string under the lower-case key "webPasswordReset".
             request.Parameters.Add("webPasswordReset", webPasswordReset.ToXmlString())
-            Dim response As Fundamentals.Model.Provider.Response = WebServiceProvider.Execute(Job.SaveWebPasswordReset, request)
+            Dim response As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Response = WebServiceProvider.Execute(Job.SaveWebPasswordReset, request)
 
             ' CType turns the reply text into the id, so "21" gives 21. Non-numeric text raises
             ' InvalidCastException.

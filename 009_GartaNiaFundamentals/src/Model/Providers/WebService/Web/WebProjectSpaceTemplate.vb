@@ -47,9 +47,9 @@ Namespace Model.Providers.WebService.Web
 
             ' New Request without parentheses builds the same empty request as New Request() in
             ' the other providers.
-            Dim request As New Fundamentals.Model.Provider.Request
+            Dim request As New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request
             request.Parameters.Add("WebProjectSpaceTemplateId", webProjectSpaceTemplateId)
-            Dim response As Fundamentals.Model.Provider.Response = WebServiceProvider.Execute(Job.LoadWebProjectSpaceTemplateById, request)
+            Dim response As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Response = WebServiceProvider.Execute(Job.LoadWebProjectSpaceTemplateById, request)
 
             If response.ServerReturnedNull Then
                 Return Nothing
@@ -66,10 +66,10 @@ Namespace Model.Providers.WebService.Web
         ''' <returns>A Web Project Space Template.</returns>
         Public Overrides Function LoadByCompoundUrl(compoundUrl As String) As Model.Web.WebProjectSpaceTemplate
 
-            Dim request As New Fundamentals.Model.Provider.Request
+            Dim request As New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request
             ' The compound url is sent exactly as given, with no normalising on this side.
             request.Parameters.Add("CompoundUrl", compoundUrl)
-            Dim response As Fundamentals.Model.Provider.Response = WebServiceProvider.Execute(Job.LoadWebProjectSpaceTemplateByCompoundUrl, request)
+            Dim response As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Response = WebServiceProvider.Execute(Job.LoadWebProjectSpaceTemplateByCompoundUrl, request)
 
             ' A null reply returns Nothing, so callers must check before using the template.
             If response.ServerReturnedNull Then
@@ -87,9 +87,9 @@ Namespace Model.Providers.WebService.Web
         ''' <returns>A list of web project space template.</returns>
         Public Overrides Function LoadByPageTemplateId(pageTemplateId As Integer) As Model.GartaNiaObjectList(Of Model.Web.WebProjectSpaceTemplate)
 
-            Dim request As New Fundamentals.Model.Provider.Request
+            Dim request As New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request
             request.Parameters.Add("PageTemplateId", pageTemplateId)
-            Dim response As Fundamentals.Model.Provider.Response = WebServiceProvider.Execute(Job.LoadWebProjectSpaceTemplateByPageTemplateId, request)
+            Dim response As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Response = WebServiceProvider.Execute(Job.LoadWebProjectSpaceTemplateByPageTemplateId, request)
 
             ' A null reply gives Nothing rather than an empty list.
             If response.ServerReturnedNull Then
@@ -107,12 +107,12 @@ Namespace Model.Providers.WebService.Web
         ''' <returns>A list of web project space templates.</returns>
         Public Overrides Function LoadAll(Optional loadChildItems As Boolean = False) As Model.GartaNiaObjectList(Of Model.Web.WebProjectSpaceTemplate)
 
-            Dim request As New Fundamentals.Model.Provider.Request
+            Dim request As New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request
             ' The flag is always sent, so a call that omits it sends False. Optional defaults in
             ' VB are fixed into each calling site when it is compiled, so changing the default
             ' also needs callers rebuilt.
             request.Parameters.Add("LoadChildItems", loadChildItems)
-            Dim response As Fundamentals.Model.Provider.Response = WebServiceProvider.Execute(Job.LoadAllWebProjectSpaceTemplates, request)
+            Dim response As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Response = WebServiceProvider.Execute(Job.LoadAllWebProjectSpaceTemplates, request)
 
             If response.ServerReturnedNull Then
                 Return Nothing
@@ -128,7 +128,7 @@ Namespace Model.Providers.WebService.Web
         ''' <param name="webProjectSpaceTemplateId">The web project space template id.</param>
         Public Overrides Sub Delete(webProjectSpaceTemplateId As Integer)
 
-            Dim request As New Fundamentals.Model.Provider.Request
+            Dim request As New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request
             request.Parameters.Add("WebProjectSpaceTemplateId", webProjectSpaceTemplateId)
             WebServiceProvider.Execute(Job.DeleteWebProjectSpaceTemplate, request)
 
@@ -141,9 +141,9 @@ Namespace Model.Providers.WebService.Web
         ''' <returns>A id of the saved WebProjectSpaceTemplate.</returns>
         Public Overrides Function Save(webProjectSpaceTemplate As Model.Web.WebProjectSpaceTemplate) As Integer
 
-            Dim request As New Fundamentals.Model.Provider.Request
+            Dim request As New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request
             request.Parameters.Add("WebProjectSpaceTemplate", webProjectSpaceTemplate.ToXmlString())
-            Dim response As Fundamentals.Model.Provider.Response = WebServiceProvider.Execute(Job.SaveWebProjectSpaceTemplate, request)
+            Dim response As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Response = WebServiceProvider.Execute(Job.SaveWebProjectSpaceTemplate, request)
 
             ' CType turns the reply text into the id, so "40" gives 40. Non-numeric text raises
             ' InvalidCastException.
@@ -157,9 +157,9 @@ Namespace Model.Providers.WebService.Web
         ''' </summary>
         Public Overrides Function LoadWebProjectSpaceTemplateById(webProjectSpaceTemplateId As Integer) As Model.GartaNiaObjectList(Of Model.Web.WebProjectSpaceTemplate)
 
-            Dim request As New Fundamentals.Model.Provider.Request
+            Dim request As New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request
             request.Parameters.Add("WebProjectSpaceTemplateId", webProjectSpaceTemplateId)
-            Dim response As Fundamentals.Model.Provider.Response = WebServiceProvider.Execute(Job.LoadWebProjectSpaceTemplateChildItemsById, request)
+            Dim response As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Response = WebServiceProvider.Execute(Job.LoadWebProjectSpaceTemplateChildItemsById, request)
 
             ' A null reply gives Nothing rather than an empty list.
             If response.ServerReturnedNull Then
@@ -179,13 +179,13 @@ Namespace Model.Providers.WebService.Web
         ''' <returns>True or false.</returns>
         Public Overrides Function CheckUrl(webProjectSpaceTemplateId As Integer, url As String, parentId As Integer) As Boolean
 
-            Dim request As New Fundamentals.Model.Provider.Request
+            Dim request As New GartaNia.Fundamentals.Model.Providers.WebService.Provider.Request
             request.Parameters.Add("WebProjectSpaceTemplateId", webProjectSpaceTemplateId)
             ' The parent id goes with the url, and both keys are lower case ("parentId", "url").
             request.Parameters.Add("parentId", parentId)
             request.Parameters.Add("url", url)
             ' The url check is carried out through the CheckWebProjectSpaceTemplateName job.
-            Dim response As Fundamentals.Model.Provider.Response = WebServiceProvider.Execute(Job.CheckWebProjectSpaceTemplateName, request)
+            Dim response As GartaNia.Fundamentals.Model.Providers.WebService.Provider.Response = WebServiceProvider.Execute(Job.CheckWebProjectSpaceTemplateName, request)
 
             If response.ServerReturnedNull Then
                 ' A null reply yields False, the same result as a negative answer.

@@ -27,7 +27,7 @@ Public Class WebHook
     Public Overrides Sub Delete(webHookId As Integer)
         Dim Request = New Provider.Request
         Request.Parameters.Add("id", webHookId)
-        WebServiceProvider.Execute(JobWebService.WebHookDelete, Request)
+        WebServiceProvider.Execute(Enums.Job.WebHookDelete, Request)
     End Sub
 
     ''' <summary>
@@ -37,7 +37,7 @@ Public Class WebHook
     Public Overrides Function Save(webhook As Fundamentals.Model.WebHook.WebHook) As Integer
         Dim Request = New Provider.Request
         Request.Parameters.Add("webhook", webhook.ToXmlString)
-        Dim Response = WebServiceProvider.Execute(JobWebService.WebHookSave, Request)
+        Dim Response = WebServiceProvider.Execute(Enums.Job.WebHookSave, Request)
 
         If (Response.ServerReturnedNull) Then
             Return Nothing
@@ -48,7 +48,7 @@ Public Class WebHook
 
     Public Overrides Function LoadAll() As GartaNiaObjectList(Of Fundamentals.Model.WebHook.WebHook)
         Dim Request = New Provider.Request
-        Dim Response = WebServiceProvider.Execute(JobWebService.WebHookLoadAll, Request)
+        Dim Response = WebServiceProvider.Execute(Enums.Job.WebHookLoadAll, Request)
 
         If (Response.ServerReturnedNull) Then
             Return Nothing
@@ -60,7 +60,7 @@ Public Class WebHook
     Public Overrides Function LoadById(webHookId As Integer) As Fundamentals.Model.WebHook.WebHook
         Dim Request = New Provider.Request
         Request.Parameters.Add("webhookId", webHookId)
-        Dim Response = WebServiceProvider.Execute(JobWebService.WebHookLoadById, Request)
+        Dim Response = WebServiceProvider.Execute(Enums.Job.WebHookLoadById, Request)
 
         If (Response.ServerReturnedNull) Then
             Return Nothing
@@ -77,7 +77,7 @@ Public Class WebHook
         Dim Request = New Provider.Request
         Request.Parameters.Add("idList", idList)
         Request.Parameters.Add("tableId", tableId)
-        Dim Response = WebServiceProvider.Execute(JobWebService.WebHookLoadByTableIdListIDs, Request)
+        Dim Response = WebServiceProvider.Execute(Enums.Job.WebHookLoadByTableIdListIDs, Request)
 
         If (Response.ServerReturnedNull) Then
             Return Nothing
@@ -95,7 +95,7 @@ Public Class WebHook
         Request.Parameters.Add("tableId", tableId)
         Request.Parameters.Add("eventType", CInt(eventType))
         Request.Parameters.Add("typeId", typeId)
-        Dim Response = WebServiceProvider.Execute(JobWebService.WebHookLoadAllHomogeneous, Request)
+        Dim Response = WebServiceProvider.Execute(Enums.Job.WebHookLoadAllHomogeneous, Request)
 
         If (Response.ServerReturnedNull) Then
             Return Nothing
@@ -113,7 +113,7 @@ Public Class WebHook
         Dim Request = New Provider.Request
         Request.Parameters.Add("name", name)
         Request.Parameters.Add("webhookId", webHookId)
-        Dim Response = WebServiceProvider.Execute(JobWebService.WebHookIsValidName, Request)
+        Dim Response = WebServiceProvider.Execute(Enums.Job.WebHookIsValidName, Request)
 
         If (Response.ServerReturnedNull) Then
             Return Nothing

@@ -23,13 +23,13 @@ Public Class WebHookEvent
 
     Public Overrides Sub DeleteObsolete()
         Dim Request = New Provider.Request
-        WebServiceProvider.Execute(JobWebService.WebHookEventDeleteObsolete, Request)
+        WebServiceProvider.Execute(Enums.Job.WebHookEventDeleteObsolete, Request)
     End Sub
 
     Public Overrides Function Save(webhookEvent As Fundamentals.Model.WebHook.WebHookEvent) As Integer
         Dim Request = New Provider.Request
         Request.Parameters.Add("webhookEvent", webhookEvent.ToXmlString)
-        Dim Response = WebServiceProvider.Execute(JobWebService.WebHookEventSave, Request)
+        Dim Response = WebServiceProvider.Execute(Enums.Job.WebHookEventSave, Request)
 
         If (Response.ServerReturnedNull) Then
             Return Nothing
@@ -46,7 +46,7 @@ Public Class WebHookEvent
         Dim Request = New Provider.Request
         Request.Parameters.Add("webhookId", webhookId)
         Request.Parameters.Add("webhookEventStartId", webhookEventStartId)
-        Dim Response = WebServiceProvider.Execute(JobWebService.WebHookEventLoadAllByWebHookId, Request)
+        Dim Response = WebServiceProvider.Execute(Enums.Job.WebHookEventLoadAllByWebHookId, Request)
 
         If (Response.ServerReturnedNull) Then
             Return Nothing
@@ -65,7 +65,7 @@ Public Class WebHookEvent
 
     Public Overrides Function LoadAllPending() As GartaNiaObjectList(Of Model.WebHook.WebHookEvent)
         Dim Request = New Provider.Request
-        Dim Response = WebServiceProvider.Execute(JobWebService.WebHookEventLoadAllPending, Request)
+        Dim Response = WebServiceProvider.Execute(Enums.Job.WebHookEventLoadAllPending, Request)
 
         If (Response.ServerReturnedNull) Then
             Return Nothing

@@ -1,0 +1,17 @@
+Namespace Model.Providers.WebService
+    ''' <summary>
+    ''' Members of the abstract provider that this storage does not serve: each throws
+    ''' NotImplementedException, as the provider's other unsupported members do.
+    ''' </summary>
+    Partial Public Class User
+
+        Public Overrides Function LoadUserId() As Int32
+            Throw New NotImplementedException("LoadUserId is not implemented in WebServiceProvider")
+        End Function
+
+        Public Overrides Function LoadNeedsIndexing() As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Users.User)
+            Throw New NotImplementedException("LoadNeedsIndexing is not implemented in WebServiceProvider")
+        End Function
+
+    End Class
+End Namespace
