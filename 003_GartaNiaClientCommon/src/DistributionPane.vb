@@ -245,7 +245,7 @@ Public Class DistributionPane
             If handleAsLoggedOut Then
                 ' Logs to the server only when the last check found it reachable. Otherwise it
                 ' goes to the local track file.
-                LogException.LogFromClient(MyApplication.Provider, ex, True)
+                Fundamentals.Model.Log.LogException.LogFromClient(MyApplication.Provider, ex, True)
             Else
                 Track("Error in UpdateTemplatePermission:" + vbCrLf + ex.ToString(), False)
             End If
@@ -272,7 +272,7 @@ Public Class DistributionPane
                         ConnectionCheckLastResult = MyApplication.Provider.CheckWebServer(message)
                     Else
                         Try
-                            License.License.GetCountOtherActiveUsers(MyApplication.Provider, MyApplication.Provider.Session.Guid.ToString())
+                            Fundamentals.Model.License.License.GetCountOtherActiveUsers(MyApplication.Provider, MyApplication.Provider.Session.Guid.ToString())
                             ConnectionCheckLastResult = Provider.CheckWebServerResult.Available
                         Catch ex As Exception
                             ConnectionCheckLastResult = Provider.CheckWebServerResult.NotAvailable
@@ -415,7 +415,7 @@ Public Class DistributionPane
                             If MyApplication.Provider.CurrentUser IsNot Nothing Then
                                 account = MyApplication.Provider.CurrentUser.Account
                             End If
-                            If User.IsAccountDevelopersUkraine(account) Then
+                            If Fundamentals.Model.Users.User.IsAccountDevelopersUkraine(account) Then
                                 _IsNeedTrack = True
                             End If
                         End If
@@ -449,8 +449,8 @@ Public Class DistributionPane
 
             ' Appends only if the file already exists next to the assembly. Creating that file is
             ' what turns tracking on.
-            If (Not String.IsNullOrEmpty(TrackPath) AndAlso File.Exists(TrackPath)) Then
-                File.AppendAllText(TrackPath, $"{DateTime.Now.ToShortDateString()} {DateTime.Now.ToLongTimeString()} : {message}{vbCrLf}")
+            If (Not String.IsNullOrEmpty(TrackPath) AndAlso System.IO.File.Exists(TrackPath)) Then
+                System.IO.File.AppendAllText(TrackPath, $"{DateTime.Now.ToShortDateString()} {DateTime.Now.ToLongTimeString()} : {message}{vbCrLf}")
             End If
         Catch ex As Exception
         End Try

@@ -69,7 +69,7 @@ Public Class DocumentInfoControl
     Private _SelectedNode As Fundamentals.Model.Nodes.NodeBase
     <DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)>
     <Browsable(False)>
-    Public Property SelectedNode As NodeBase
+    Public Property SelectedNode As Fundamentals.Model.Nodes.NodeBase
         Get
             Return _SelectedNode
         End Get
@@ -183,15 +183,15 @@ Public Class DocumentInfoControl
 
 #Region "Public Properties computed"
 
-    Private _DocumentTypes As GartaNiaObjectList(Of DocumentType)
-    Public ReadOnly Property DocumentTypes As GartaNiaObjectList(Of DocumentType)
+    Private _DocumentTypes As GartaNiaObjectList(Of Fundamentals.Model.DocumentType)
+    Public ReadOnly Property DocumentTypes As GartaNiaObjectList(Of Fundamentals.Model.DocumentType)
         Get
             If _DocumentTypes Is Nothing Then
                 ' A missing result becomes an empty list, so callers can use Count without a null
                 ' check.
-                _DocumentTypes = DocumentType.LoadAllAllowed(MyApplication.Provider, DocumentTypeAccessibility.AllowedForUser, True, Nothing)
+                _DocumentTypes = Fundamentals.Model.DocumentType.LoadAllAllowed(MyApplication.Provider, DocumentTypeAccessibility.AllowedForUser, True, Nothing)
                 If _DocumentTypes Is Nothing Then
-                    _DocumentTypes = New GartaNiaObjectList(Of DocumentType)
+                    _DocumentTypes = New GartaNiaObjectList(Of Fundamentals.Model.DocumentType)
                 End If
             End If
             Return _DocumentTypes
@@ -392,7 +392,7 @@ Public Class DocumentInfoControl
         Next
         documentToEdit.DailyMailParts = dailyMailParts
         If sourceDocument.ConversationItems IsNot Nothing Then
-            Dim newConversationItems As New GartaNiaObjectList(Of Conversation)
+            Dim newConversationItems As New GartaNiaObjectList(Of Fundamentals.Model.ConversationV2.Conversation)
             For Each conversationItem In sourceDocument.ConversationItems
                 newConversationItems.Add(conversationItem.Clone)
             Next
@@ -476,9 +476,9 @@ Public Class DocumentInfoControl
 
     Private Sub DocumentStatus_FillCombobox()
         If ShowDocumentStatus Then
-            Dim selectedType As DocumentType
+            Dim selectedType As Fundamentals.Model.DocumentType
             If DocumentTypeComboBox.SelectedIndex <> -1 Then
-                selectedType = DirectCast(Me.DocumentTypeComboBox.SelectedItem, DocumentType)
+                selectedType = DirectCast(Me.DocumentTypeComboBox.SelectedItem, Fundamentals.Model.DocumentType)
             Else
                 selectedType = Nothing
             End If
@@ -687,7 +687,7 @@ Public Class DocumentInfoControl
         End If
     End Sub
 
-    Private Function HasPermissions(node As NodeBase, permissionType As Fundamentals.Enums.Function) As Boolean
+    Private Function HasPermissions(node As Fundamentals.Model.Nodes.NodeBase, permissionType As Fundamentals.Enums.Function) As Boolean
         Dim isPermitted As Boolean
         Dim nodePermission As ClientObjects.Permission
         If node Is Nothing Then
@@ -864,9 +864,9 @@ Public Class DocumentInfoControl
     Private TypeToolTip As New ToolTip()
 
     Private Sub DocumentTypeComboBox_MouseHover(sender As Object, e As EventArgs) Handles DocumentTypeComboBox.MouseHover
-        Dim selected As DocumentType
+        Dim selected As Fundamentals.Model.DocumentType
         If DocumentTypeComboBox.SelectedItem IsNot Nothing Then
-            selected = DirectCast(DocumentTypeComboBox.SelectedItem, DocumentType)
+            selected = DirectCast(DocumentTypeComboBox.SelectedItem, Fundamentals.Model.DocumentType)
             If selected IsNot Nothing Then
                 Dim p As Point = DocumentTypeComboBox.PointToClient(Cursor.Position)
                 ' The tooltip is placed 10 px right of and 20 px below the cursor, and disappears

@@ -74,15 +74,15 @@ Partial Public Class ImportEMail
         If documentEmail Is Nothing OrElse documentEmail.Item(False) Is Nothing Then Return False
 
         If Not documentEmail.Location Is Nothing AndAlso documentEmail.Location.IsSaveMessage Then
-            Dim cloneDoc As Document = documentEmail.Item(False).CloneDocument()
+            Dim cloneDoc As Fundamentals.Model.Document = documentEmail.Item(False).CloneDocument()
             Dim form As MetaForms.Form = MetaFormCache.MetaForm(MyApplication.Provider, documentEmail.Item(False).DocumentType.DesignId)
-            Document.CreateCustomDataAndParts(MyApplication.Provider, documentEmail.Item(False), documentEmail.Item(False).CustomData, form)
+            Fundamentals.Model.Document.CreateCustomDataAndParts(MyApplication.Provider, documentEmail.Item(False), documentEmail.Item(False).CustomData, form)
 
             ' A document with a FileId but no loaded file takes its parent from the import
             ' wizard cache. If the cache has none, this is logged and File stays Nothing, so
             ' the check below skips the document.
             If cloneDoc.FileId > 0 AndAlso cloneDoc.FileGetWithotLoad Is Nothing Then
-                Dim pFile As File = ImportWizardCache.GetTargetFileById(cloneDoc.FileId)
+                Dim pFile As Fundamentals.Model.File = ImportWizardCache.GetTargetFileById(cloneDoc.FileId)
                 If pFile Is Nothing Then
                     ExceptionHandle(String.Format("Null reference for parent file with FileId {0}", cloneDoc.FileId), False)
                 Else
@@ -96,13 +96,13 @@ Partial Public Class ImportEMail
 
         For Each item As OutlookDocumentAttachmentClass In documentEmail.ChildItems
             If item.Attachment.IsNeedImport Then
-                Dim a As Document = item.Item(True)
+                Dim a As Fundamentals.Model.Document = item.Item(True)
                 If Not a Is Nothing Then
-                    Dim cloneDoc As Document = a.CloneDocument()
+                    Dim cloneDoc As Fundamentals.Model.Document = a.CloneDocument()
                     Dim form As MetaForms.Form = MetaFormCache.MetaForm(MyApplication.Provider, cloneDoc.DocumentType.DesignId)
-                    Document.CreateCustomDataAndParts(MyApplication.Provider, cloneDoc, cloneDoc.CustomData, form)
+                    Fundamentals.Model.Document.CreateCustomDataAndParts(MyApplication.Provider, cloneDoc, cloneDoc.CustomData, form)
                     If cloneDoc.FileId > 0 AndAlso cloneDoc.FileGetWithotLoad Is Nothing Then
-                        Dim pFile As File = ImportWizardCache.GetTargetFileById(cloneDoc.FileId)
+                        Dim pFile As Fundamentals.Model.File = ImportWizardCache.GetTargetFileById(cloneDoc.FileId)
                         If pFile Is Nothing Then
                             ExceptionHandle(String.Format("Null reference for parent file with FileId {0}", cloneDoc.FileId), False)
                         Else

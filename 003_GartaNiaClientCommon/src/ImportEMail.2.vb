@@ -235,12 +235,12 @@ Partial Public Class ImportEMail
     ''' Loaded once with Create accessibility and shared by all three default-type lookups. A
     ''' Nothing result is replaced by an empty list, so those Any calls never see Nothing.
     ''' </summary>
-    Private ReadOnly Property DocumentTypes As GartaNiaObjectList(Of DocumentType)
+    Private ReadOnly Property DocumentTypes As GartaNiaObjectList(Of Fundamentals.Model.DocumentType)
         Get
             If _DocumentTypes Is Nothing Then
-                _DocumentTypes = DocumentType.LoadAllAllowed(MyApplication.Provider, DocumentTypeAccessibility.Create, True, Nothing)
+                _DocumentTypes = Fundamentals.Model.DocumentType.LoadAllAllowed(MyApplication.Provider, DocumentTypeAccessibility.Create, True, Nothing)
                 If _DocumentTypes Is Nothing Then
-                    _DocumentTypes = New GartaNiaObjectList(Of DocumentType)
+                    _DocumentTypes = New GartaNiaObjectList(Of Fundamentals.Model.DocumentType)
                 End If
             End If
             Return _DocumentTypes
@@ -352,7 +352,7 @@ Partial Public Class ImportEMail
             Dim allowed As Boolean
             If AllAttachmentList IsNot Nothing AndAlso AllAttachmentList.Count > 0 Then
                 For Each attachment As OutlookDocumentAttachmentClass In AllAttachmentList
-                    If Document.IsExtensionSupportedForDailyMail(attachment(False).Extension) Then
+                    If Fundamentals.Model.Document.IsExtensionSupportedForDailyMail(attachment(False).Extension) Then
                         allowed = True
                     End If
                 Next

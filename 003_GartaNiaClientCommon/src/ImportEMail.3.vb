@@ -266,7 +266,7 @@ Partial Public Class ImportEMail
         Using provider As Fundamentals.Model.Provider = MyApplication.Provider.Clone
             direction = Fundamentals.Model.DocumentDirection.LoadAll(provider)
             ' "None" is put first so the default selection means no direction.
-            direction.Insert(0, New Fundamentals.Model.DocumentDirection(provider) With {.DocumentDirection = DocumentDirection.None})
+            direction.Insert(0, New Fundamentals.Model.DocumentDirection(provider) With {.DocumentDirection = Fundamentals.Enums.DocumentDirection.None})
         End Using
 
         ' Fill the combobox

@@ -404,7 +404,7 @@ Partial Public Class ImportEMail
     ''' falls through and returns 0.
     ''' </summary>
     Private Function GetDefaultDocumentTypeIdForAttachment() As Integer
-        Dim docTypeList As GartaNiaObjectList(Of DocumentType) = DocumentTypes
+        Dim docTypeList As GartaNiaObjectList(Of Fundamentals.Model.DocumentType) = DocumentTypes
         Dim defaultDocTypeId As Integer
         If DailyMailNodeSelected Then
             defaultDocTypeId = DefaultDailyMailAttachmentDocumentTypeId
@@ -458,9 +458,9 @@ Partial Public Class ImportEMail
                 ' A new GUID subfolder on every call keeps two attachments with the same file
                 ' name, or a copy still open in a viewer, from sharing a path.
                 Dim guidText As String = Guid.NewGuid.ToString
-                Dim tempDir As String = Path.Combine(userHomeDir + "\GartaNia\Read Only", guidText)
+                Dim tempDir As String = System.IO.Path.Combine(userHomeDir + "\GartaNia\Read Only", guidText)
                 GartaNia.Functions.File.CheckExistsOrCreateFolder(tempDir)
-                tempPath = Path.Combine(tempDir, outlookDocumentAttachment.Attachment.OutlookAttachment.FileName)
+                tempPath = System.IO.Path.Combine(tempDir, outlookDocumentAttachment.Attachment.OutlookAttachment.FileName)
 
                 ' Any file left at this path is removed before SaveAsFile writes the attachment
                 ' there.
@@ -472,7 +472,7 @@ Partial Public Class ImportEMail
                 ' its file location only if the target file is not already there. The extracted
                 ' file is opened instead of the saved copy.
                 If outlookDocumentAttachment.Attachment.IsPartOfArchive Then
-                    Dim archivedFilePath As String = Path.Combine(Path.GetDirectoryName(outlookDocumentAttachment.Attachment.FileLocation), outlookDocumentAttachment.Attachment.ArchiveFileLocation)
+                    Dim archivedFilePath As String = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(outlookDocumentAttachment.Attachment.FileLocation), outlookDocumentAttachment.Attachment.ArchiveFileLocation)
                     If Not GartaNia.Functions.File.FileExists(archivedFilePath) Then
                         GartaNia.Functions.ZipForge.UnzipData(outlookDocumentAttachment.Attachment.FileLocation, Nothing, "")
                     End If
@@ -493,7 +493,7 @@ Partial Public Class ImportEMail
                 ' 1155 is the Win32 code for a file type with no associated application, so the
                 ' user is told which extension lacks a viewer instead of getting a generic error.
                 If ex.NativeErrorCode = 1155 Then
-                    MsgBox(Label.GetLabel("@General_YouDoNotHaveTheRightSoftware", New String() {Path.GetExtension(tempPath)}), MsgBoxStyle.Exclamation, Label.GetLabel("@general_gartania"))
+                    MsgBox(Label.GetLabel("@General_YouDoNotHaveTheRightSoftware", New String() {System.IO.Path.GetExtension(tempPath)}), MsgBoxStyle.Exclamation, Label.GetLabel("@general_gartania"))
                 Else
                     MsgBox(Label.GetLabel("@General_UnableOpenAttachment"), MsgBoxStyle.Information, Label.GetLabel("@General_GartaNia"))
                     GartaNia.Fundamentals.Model.Log.LogException.LogFromOutlook(MyApplication.Provider, ex.ToString, True)

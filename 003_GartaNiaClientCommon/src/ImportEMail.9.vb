@@ -201,7 +201,7 @@ Partial Public Class ImportEMail
         End If
     End Sub
 
-    Private Sub CopyDocumentProperties(sourceDocument As Document, destDocument As Document, Optional copyOutlookFields As Boolean = False, Optional overwriteEmptyFields As Boolean = True)
+    Private Sub CopyDocumentProperties(sourceDocument As Fundamentals.Model.Document, destDocument As Fundamentals.Model.Document, Optional copyOutlookFields As Boolean = False, Optional overwriteEmptyFields As Boolean = True)
         With destDocument
             ' Custom data is always merged with the source winning, independent of
             ' overwriteEmptyFields.
@@ -225,13 +225,13 @@ Partial Public Class ImportEMail
             End If
         End With
 
-        Dim partCopy As GartaNiaObjectList(Of Part.Part) = sourceDocument.Parts
-        Dim responsiblePartNew As GartaNiaObjectList(Of Part.Part)
+        Dim partCopy As GartaNiaObjectList(Of Fundamentals.Model.Part.Part) = sourceDocument.Parts
+        Dim responsiblePartNew As GartaNiaObjectList(Of Fundamentals.Model.Part.Part)
 
         If (partCopy IsNot Nothing AndAlso partCopy.Count > 0) Then
-            responsiblePartNew = New GartaNiaObjectList(Of Part.Part)
-            For Each sourcePart As Part.Part In partCopy
-                Dim partNew As Part.Part = sourcePart.Clone
+            responsiblePartNew = New GartaNiaObjectList(Of Fundamentals.Model.Part.Part)
+            For Each sourcePart As Fundamentals.Model.Part.Part In partCopy
+                Dim partNew As Fundamentals.Model.Part.Part = sourcePart.Clone
 
                 ' The identifiers are cleared so the copies carry none of the source's record ids.
                 partNew.RecordId = 0
@@ -382,7 +382,7 @@ Partial Public Class ImportEMail
     ''' </summary>
     Private Sub AssignPermissions()
         Try
-            Dim oCurrentUser As User = DirectCast(MyApplication.Provider, ModelProvider).CurrentUser
+            Dim oCurrentUser As Fundamentals.Model.Users.User = DirectCast(MyApplication.Provider, ModelProvider).CurrentUser
             If Not IO.Directory.Exists(oCurrentUser.RealHomeDirectory) Then
                 IO.Directory.CreateDirectory(oCurrentUser.RealHomeDirectory)
                 IO.Directory.CreateDirectory(oCurrentUser.HomeDirectoryReadOnly)
@@ -542,11 +542,11 @@ Partial Public Class ImportEMail
                     ' A maximized wizard stays maximized. A minimized or normal one is shown
                     ' normally and brought to the foreground before the dialog opens.
                     Select Case MyBase.WindowState
-                        Case FormWindowState.Maximized
+                        Case System.Windows.Forms.FormWindowState.Maximized
                             SimpleFormBase.ShowWindow(Me.Handle.ToInt32(), 3) 'SW_SHOWMAXIMIZED = &H3
-                        Case FormWindowState.Minimized
+                        Case System.Windows.Forms.FormWindowState.Minimized
                             SimpleFormBase.ShowWindow(Me.Handle.ToInt32(), 1) 'SW_SHOWNORMAL = &H1
-                        Case FormWindowState.Normal
+                        Case System.Windows.Forms.FormWindowState.Normal
                             SimpleFormBase.ShowWindow(Me.Handle.ToInt32(), 1) 'SW_SHOWNORMAL = &H1
                     End Select
 
@@ -559,7 +559,7 @@ Partial Public Class ImportEMail
             frm.InnerControl = innerControl
             Return frm.ShowDialog(form)
         Catch ex As Exception
-            LogException.LogFromOutlook(MyApplication.Provider, ex.ToString, True)
+            Fundamentals.Model.Log.LogException.LogFromOutlook(MyApplication.Provider, ex.ToString, True)
         End Try
     End Function
 

@@ -84,7 +84,7 @@ Partial Public Class ImportEMail
     Private _CheckedNodes As GartaNiaObjectList(Of NodeBase)
     Private _NeedImportAttachmentsCB As GartaNiaObjectList(Of Boolean)
     Private _DocList As OutlookLocation
-    Private _DocumentTypes As GartaNiaObjectList(Of DocumentType)
+    Private _DocumentTypes As GartaNiaObjectList(Of Fundamentals.Model.DocumentType)
     ''' <summary>
     ''' Nullable, so "no default type set" (Nothing) stays distinct from a type id of 0.
     ''' </summary>

@@ -288,7 +288,7 @@ Public Class ImportOfficeDocument
     ''' the wanted file type just before. The callers do that while computing the first
     ''' argument.
     ''' </summary>
-    Private Function GetDesign(ByVal designId As Integer, ByVal file As Fundamentals.Model.File, Optional ByVal typeOpenForm As Userinterface.Designer.NewModelFormDesignBase.OpenFormMode = Designer.NewModelFormDesignBase.OpenFormMode.AllowExtending) As Userinterface.Designer.FileFormDesign
+    Private Function GetDesign(ByVal designId As Integer, ByVal file As Fundamentals.Model.File, Optional ByVal typeOpenForm As Client.Userinterface.Designer.NewModelFormDesignBase.OpenFormMode = Designer.NewModelFormDesignBase.OpenFormMode.AllowExtending) As Client.Userinterface.Designer.FileFormDesign
         Dim design As Designer.FileFormDesign = ActionModel.FileAction.GetDesign(Me._Form, file, typeOpenForm)
         design.ReloadFileNumberAfterSave = False
         Return design
@@ -745,10 +745,10 @@ Public Class ImportOfficeDocument
 
 #Region " Document Explorer "
 
-    Friend WithEvents DocumentExplorer As UserInterface.OU.DocumentExplorer
+    Friend WithEvents DocumentExplorer As Client.UserInterface.OU.DocumentExplorer
 
     Private Sub CreateDocumentExplorer()
-        Me.DocumentExplorer = New UserInterface.OU.DocumentExplorer()
+        Me.DocumentExplorer = New Client.UserInterface.OU.DocumentExplorer()
         Me.CentralPanel.Controls.Add(Me.DocumentExplorer, 1, 0)
         ' 
         ' MainDocumentExplorer
@@ -839,7 +839,7 @@ Public Class ImportOfficeDocument
             End If
             newOuFolder.ParentType = Me.SelectedNode.NodeType
 
-            Dim editField As New UserInterface.OUFolder.OUFolderEditField(newOuFolder)
+            Dim editField As New Client.UserInterface.OUFolder.OUFolderEditField(newOuFolder)
 
             Dim fullKey As String = "OUFolder_" + System.Guid.NewGuid().ToString()
             Dim result As System.Windows.Forms.DialogResult = CommonFunctions.OpenGartaniaObjectDocument(fullKey, editField, GetLabel("@OUFolder"), Nothing)
@@ -994,7 +994,7 @@ Public Class ImportOfficeDocument
             End If
 
             Dim res As System.Windows.Forms.DialogResult = System.Windows.Forms.DialogResult.Cancel
-            Using fileFolderEditField As New UserInterface.FileFolder.FileFolderEditField(newFileFolder, Me.FileLocationTreeView)
+            Using fileFolderEditField As New Client.UserInterface.FileFolder.FileFolderEditField(newFileFolder, Me.FileLocationTreeView)
 
                 fileFolderEditField.FileFolder = newFileFolder
                 fileFolderEditField.IsOpenedFromOfficeAddIn = True
@@ -1060,7 +1060,7 @@ Public Class ImportOfficeDocument
     Private Sub EditFolder()
         Dim folderToEdit As Fundamentals.Model.FileFolder = Fundamentals.Model.FileFolder.LoadById(MyBase.Provider, DirectCast(Me.FileLocationTreeView.SelectedNode.Tag, Nodes.NodeBase).Id)
         If folderToEdit IsNot Nothing Then
-            Using fileFolderEditField = New UserInterface.FileFolder.FileFolderEditField(folderToEdit, Me.FileLocationTreeView)
+            Using fileFolderEditField = New Client.UserInterface.FileFolder.FileFolderEditField(folderToEdit, Me.FileLocationTreeView)
                 fileFolderEditField.IsOpenedFromOfficeAddIn = True
                 fileFolderEditField.FileFolder = folderToEdit
                 ' The editor is read-only unless the user may create documents in the folder.
@@ -1092,7 +1092,7 @@ Public Class ImportOfficeDocument
     Private Sub EditOUFolder()
         Dim uOFolder As Fundamentals.Model.OUFolder = Fundamentals.Model.OUFolder.LoadById(MyBase.Provider, DirectCast(Me.FileLocationTreeView.SelectedNode.Tag, Nodes.NodeBase).Id)
         If uOFolder IsNot Nothing Then
-            Dim ouFolderEditField = New UserInterface.OUFolder.OUFolderEditField(uOFolder)
+            Dim ouFolderEditField = New Client.UserInterface.OUFolder.OUFolderEditField(uOFolder)
             ' The editor is read-only without the OU-folder edit permission.
             ouFolderEditField.IsReadOnly = Not CommonFunctions.OuFolderPermission(uOFolder.OUFolderId).HasPermission(Fundamentals.Enums.Function.OUFolder_Edit)
             Dim fullKey As String = "FileFolder_" + Guid.NewGuid().ToString
@@ -1345,8 +1345,8 @@ Public Class ImportOfficeDocument
     ''' maximum count or more. It returns False when no node is selected.
     ''' </summary>
     Public Function IsMoreThenRestrictedAmount() As Boolean
-        If SelectedNode IsNot Nothing AndAlso UserInterface.Import.ImportWizard.GetExistedDocumentsCount(SelectedNode) >= UserInterface.Import.ImportWizard.MaxCountOfDocumentsInLocation Then
-            UserInterface.Import.ImportWizard.ShowMessageAboutMaxDocumentRestriction(Me)
+        If SelectedNode IsNot Nothing AndAlso Client.UserInterface.Import.ImportWizard.GetExistedDocumentsCount(SelectedNode) >= Client.UserInterface.Import.ImportWizard.MaxCountOfDocumentsInLocation Then
+            Client.UserInterface.Import.ImportWizard.ShowMessageAboutMaxDocumentRestriction(Me)
             Return True
         End If
         Return False

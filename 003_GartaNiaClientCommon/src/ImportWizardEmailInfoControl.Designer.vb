@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class ImportWizardEmailInfoControl
-    Inherits UserInterface.BaseClasses.GartaNiaBaseControl
+    Inherits Client.UserInterface.BaseClasses.GartaNiaBaseControl
 
     'Component overrides dispose to clean up the component list.
     Protected Overrides Sub Dispose(ByVal disposing As Boolean)

@@ -3,7 +3,7 @@
 ''' an archive record get a row. The panel hides itself while it has no rows.
 ''' </summary>
 Public Class ImportWizardEmailInfoControl
-    Inherits UserInterface.BaseClasses.GartaNiaBaseControl
+    Inherits Client.UserInterface.BaseClasses.GartaNiaBaseControl
 
     Private Shared TrackPath As String = ""
 

@@ -5,7 +5,7 @@ Imports GartaNia.Functions
 ''' looks up the archive record.
 ''' </summary>
 Public Class ImportWizardEmailInfoControlItem
-    Inherits UserInterface.BaseClasses.GartaNiaBaseControl
+    Inherits Client.UserInterface.BaseClasses.GartaNiaBaseControl
 
     Private Shared TrackPath As String = ""
 

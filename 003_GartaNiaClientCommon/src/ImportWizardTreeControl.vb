@@ -1,6 +1,6 @@
 Public Class ImportWizardTreeControl
 	Inherits UserControl
-    Implements UserInterface.Forms.IHotKeysDefinable
+    Implements Client.UserInterface.Forms.IHotKeysDefinable
 
 #Region "Properties"
 
@@ -385,7 +385,7 @@ Public Class ImportWizardTreeControl
                 End If
 
                 fileFolder.ParentType = SelectedNode.NodeType
-                Dim fileFolderDesign As New UserInterface.OUFolder.OUFolderEditField(fileFolder)
+                Dim fileFolderDesign As New Client.UserInterface.OUFolder.OUFolderEditField(fileFolder)
                 Dim key As String = "OUFolder_" & System.Guid.NewGuid.ToString()
                 If CommonFunctions.OpenGartaniaObjectDocument(key, fileFolderDesign, Label.GetLabel("@OUFolder"), Nothing) = System.Windows.Forms.DialogResult.OK Then
                     ' A count above 0 means the children were still an unloaded placeholder, so
@@ -448,7 +448,7 @@ Public Class ImportWizardTreeControl
                     ' GetDesign builds from the cached _Form field, not from its designId
                     ' argument. Reading Form(type) here is what loads _Form for this file type, so
                     ' that read must happen before GetDesign runs.
-                    Dim newDocumentDesign As UserInterface.Designer.FileFormDesign = GetDesign(Form(type).FormId, fileModel, UserInterface.Designer.NewModelFormDesignBase.OpenFormMode.NewModelWithPrefixInTitleAndLocalNum)
+                    Dim newDocumentDesign As Client.UserInterface.Designer.FileFormDesign = GetDesign(Form(type).FormId, fileModel, Client.UserInterface.Designer.NewModelFormDesignBase.OpenFormMode.NewModelWithPrefixInTitleAndLocalNum)
                     With newDocumentDesign
                         ' The selected tree node is handed to the editor and comes back as
                         ' parentTreeNode in RefreshTreeNode_FileCreated.
@@ -554,7 +554,7 @@ Public Class ImportWizardTreeControl
                 End If
 
                 Dim DialogResult As DialogResult = Windows.Forms.DialogResult.Cancel
-                Using fileFolderDesign As New UserInterface.FileFolder.FileFolderEditField(fileFolder, FileLocationTreeView)
+                Using fileFolderDesign As New Client.UserInterface.FileFolder.FileFolderEditField(fileFolder, FileLocationTreeView)
                     fileFolderDesign.FileFolder = fileFolder
 
                     Dim key As String = "FileFolder_" & System.Guid.NewGuid.ToString()
@@ -624,7 +624,7 @@ Public Class ImportWizardTreeControl
     Private Sub EditFolder()
         Dim selectedFolder As Fundamentals.Model.FileFolder = Fundamentals.Model.FileFolder.LoadById(MyApplication.Provider, CType(FileLocationTreeView.SelectedNode.Tag, Fundamentals.Model.Nodes.NodeBase).Id, False)
         If selectedFolder IsNot Nothing Then
-            Using fileFolderDesign As New UserInterface.FileFolder.FileFolderEditField(selectedFolder, FileLocationTreeView)
+            Using fileFolderDesign As New Client.UserInterface.FileFolder.FileFolderEditField(selectedFolder, FileLocationTreeView)
                 fileFolderDesign.FileFolder = selectedFolder
                 ' The editor opens in read-only mode when the user lacks EditFolder permission on
                 ' this folder.
@@ -649,7 +649,7 @@ Public Class ImportWizardTreeControl
             If currentFile IsNot Nothing Then
                 ' The freshly loaded file replaces the cached copy before the editor opens.
                 ImportWizardCache.UpdateCacheLoadedFilesDict(currentFile)
-                Dim documentDesign As UserInterface.Designer.FileFormDesign = GetDesign(Form(currentFile.FileType.FileTypeId).FormId, currentFile, UserInterface.Designer.NewModelFormDesignBase.OpenFormMode.NewModelWithPrefixInTitleAndLocalNum)
+                Dim documentDesign As Client.UserInterface.Designer.FileFormDesign = GetDesign(Form(currentFile.FileType.FileTypeId).FormId, currentFile, Client.UserInterface.Designer.NewModelFormDesignBase.OpenFormMode.NewModelWithPrefixInTitleAndLocalNum)
                 ' This key depends on the file id, unlike the GUID keys used for the folder
                 ' editors.
                 Dim key As String = "Project_" & currentFile.Id.ToString
@@ -706,7 +706,7 @@ Public Class ImportWizardTreeControl
     Private Sub EditOUFolder()
         Dim selectedFolder As Fundamentals.Model.OUFolder = Fundamentals.Model.OUFolder.LoadById(MyApplication.Provider, CType(FileLocationTreeView.SelectedNode.Tag, Fundamentals.Model.Nodes.NodeBase).Id, False)
         If selectedFolder IsNot Nothing Then
-            Dim fileFolderDesign As New UserInterface.OUFolder.OUFolderEditField(selectedFolder)
+            Dim fileFolderDesign As New Client.UserInterface.OUFolder.OUFolderEditField(selectedFolder)
             fileFolderDesign.IsReadOnly = Not CommonFunctions.OuFolderPermission(selectedFolder.OUFolderId).HasPermission(Fundamentals.Enums.Function.EditOuFolder)
             Dim key As String = "FileFolder_" & System.Guid.NewGuid.ToString()
             If CommonFunctions.OpenGartaniaObjectDocument(key, fileFolderDesign, Label.GetLabel("@OUFolder"), Nothing) = Windows.Forms.DialogResult.OK Then
@@ -1067,11 +1067,11 @@ Public Class ImportWizardTreeControl
 #End Region
 
 #Region "Files and File Folder tree"
-    Private Function GetDesign(ByVal designId As Integer, ByVal file As Fundamentals.Model.File, ByVal typeOpenForm As UserInterface.Designer.NewModelFormDesignBase.OpenFormMode) As UserInterface.Designer.FileFormDesign
+    Private Function GetDesign(ByVal designId As Integer, ByVal file As Fundamentals.Model.File, ByVal typeOpenForm As Client.UserInterface.Designer.NewModelFormDesignBase.OpenFormMode) As Client.UserInterface.Designer.FileFormDesign
 
         ' _Form must already hold the form for this file's type, which the caller's Form(...) read
         ' ensures. designId is not consulted.
-        Dim documentDesign As UserInterface.Designer.FileFormDesign = ActionModel.FileAction.GetDesign(_Form, file, typeOpenForm, "")
+        Dim documentDesign As Client.UserInterface.Designer.FileFormDesign = ActionModel.FileAction.GetDesign(_Form, file, typeOpenForm, "")
         documentDesign.ReloadFileNumberAfterSave = False
 
         Return documentDesign
@@ -1277,14 +1277,14 @@ Public Class ImportWizardTreeControl
 
 #Region "HotKeys"
 
-    Private Sub SetHotKeys() Implements UserInterface.Forms.IHotKeysDefinable.SetHotKeys
+    Private Sub SetHotKeys() Implements Client.UserInterface.Forms.IHotKeysDefinable.SetHotKeys
 
-        UserInterface.Forms.HotKeysManager.SetShortCutAndRewriteToolTip(FileCreateToolStripButton, Fundamentals.Model.HotKeys.HotKey.HotKeyAction.CreateFile)
-        UserInterface.Forms.HotKeysManager.SetShortCutAndRewriteToolTip(FileFolderCreateToolStripButton, Fundamentals.Model.HotKeys.HotKey.HotKeyAction.CreateFileFolder)
-        UserInterface.Forms.HotKeysManager.SetShortCutAndRewriteToolTip(EmailFolderCreateToolStripButton, Fundamentals.Model.HotKeys.HotKey.HotKeyAction.NewEmailFolder)
-        UserInterface.Forms.HotKeysManager.SetShortCutAndRewriteToolTip(PropertiesButtonItem, Fundamentals.Model.HotKeys.HotKey.HotKeyAction.Properties)
+        Client.UserInterface.Forms.HotKeysManager.SetShortCutAndRewriteToolTip(FileCreateToolStripButton, Fundamentals.Model.HotKeys.HotKey.HotKeyAction.CreateFile)
+        Client.UserInterface.Forms.HotKeysManager.SetShortCutAndRewriteToolTip(FileFolderCreateToolStripButton, Fundamentals.Model.HotKeys.HotKey.HotKeyAction.CreateFileFolder)
+        Client.UserInterface.Forms.HotKeysManager.SetShortCutAndRewriteToolTip(EmailFolderCreateToolStripButton, Fundamentals.Model.HotKeys.HotKey.HotKeyAction.NewEmailFolder)
+        Client.UserInterface.Forms.HotKeysManager.SetShortCutAndRewriteToolTip(PropertiesButtonItem, Fundamentals.Model.HotKeys.HotKey.HotKeyAction.Properties)
         ' Properties gets both calls. The media-folder and cabinet buttons get no hotkey here.
-        UserInterface.Forms.HotKeysManager.SetShortCut(PropertiesButtonItem, Fundamentals.Model.HotKeys.HotKey.HotKeyAction.Properties)
+        Client.UserInterface.Forms.HotKeysManager.SetShortCut(PropertiesButtonItem, Fundamentals.Model.HotKeys.HotKey.HotKeyAction.Properties)
 
     End Sub
 

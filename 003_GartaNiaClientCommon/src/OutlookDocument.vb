@@ -48,7 +48,7 @@ Public MustInherit Class OutlookDocument
     ''' <summary>
     ''' The document for this item
     ''' </summary>
-    Public MustOverride Property Document(Optional ByVal fillCustomData As Boolean = False) As Document
+    Public MustOverride Property Document(Optional ByVal fillCustomData As Boolean = False) As Fundamentals.Model.Document
 
     ''' <summary>
     ''' Access to the location the document will be imported into
@@ -219,7 +219,7 @@ Public MustInherit Class OutlookDocument
         Return newStr
     End Function 'ChangeAddressString
 
-    Private Sub UpdateDocumentParts(document As Document, ByVal email As Mail)
+    Private Sub UpdateDocumentParts(document As Fundamentals.Model.Document, ByVal email As Mail)
         ' Parts are added at most once per instance, even if a later call passes a different
         ' document. The flag stays False while the setting is off, so a later call checks the
         ' setting again.
@@ -349,19 +349,19 @@ Public MustInherit Class OutlookDocument
         End If
     End Sub
 
-    Public Function CreateDocument(ByVal email As Mail, ByVal fillCustomData As Boolean) As Document
+    Public Function CreateDocument(ByVal email As Mail, ByVal fillCustomData As Boolean) As Fundamentals.Model.Document
         If MyApplication.Provider Is Nothing Then
             Return Nothing
         End If
 
-        Dim document As Document = document.Create(MyApplication.Provider)
+        Dim document As Fundamentals.Model.Document = document.Create(MyApplication.Provider)
 
         UpdateDocument(document, email, fillCustomData)
 
         Return document
     End Function
 
-    Public Sub UpdateDocument(ByRef document As Document,
+    Public Sub UpdateDocument(ByRef document As Fundamentals.Model.Document,
                               ByVal email As Mail,
                               ByVal fillCustomData As Boolean)
 
@@ -474,7 +474,7 @@ Public MustInherit Class OutlookDocument
     End Enum
 
     Public Function Edit() As Boolean
-        Dim document As Document
+        Dim document As Fundamentals.Model.Document
 
         ' Only the first edit refreshes the e-mail properties; later edits skip straight to
         ' the form.
@@ -505,7 +505,7 @@ Public MustInherit Class OutlookDocument
         End If
 
         Dim editActionType As ActionModel.Action.ActionType = Nothing
-        If Client.CommonDocumentAction.Document_Edit(document, Nothing, 0, True, False, Nothing, True, False, editActionType, UserInterface.Designer.NewModelFormDesignBase.OpenFormMode.Edit, False, False, Nothing, False) = DialogResult.OK Then
+        If Client.CommonDocumentAction.Document_Edit(document, Nothing, 0, True, False, Nothing, True, False, editActionType, Client.UserInterface.Designer.NewModelFormDesignBase.OpenFormMode.Edit, False, False, Nothing, False) = DialogResult.OK Then
             document.SuppressSettingDefaultValues = True 'Otherwise any default setting values are applied to the changes in the edit form
 
             DocumentHelper.CopyAllDocumentProperties(document, Me.Document, Me.CustomFields)

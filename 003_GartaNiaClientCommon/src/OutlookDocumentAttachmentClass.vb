@@ -27,7 +27,7 @@ Public Class OutlookDocumentAttachmentClass
     ''' <summary>
     ''' Gets the document for the current attachment
     ''' </summary>
-    Private _Document As Document
+    Private _Document As Fundamentals.Model.Document
 
     Private _Password As String
 
@@ -39,14 +39,14 @@ Public Class OutlookDocumentAttachmentClass
 
     Private _ActionType As AttachmentActionType = AttachmentActionType.AttachToEmail
     Private _ParentNode As GartaNia.Fundamentals.Model.Nodes.NodeBase
-    Private _ParentDocument As Document
+    Private _ParentDocument As Fundamentals.Model.Document
 
 #End Region
 
 #Region "Properties"
 
 
-    Public Overrides Property Document(Optional ByVal fillCustomData As Boolean = False) As Document
+    Public Overrides Property Document(Optional ByVal fillCustomData As Boolean = False) As Fundamentals.Model.Document
         Get
             If _Document Is Nothing Then
                 _Document = CreateDocument(Attachment.Email, fillCustomData)
@@ -72,7 +72,7 @@ Public Class OutlookDocumentAttachmentClass
 
             Return _Document
         End Get
-        Set(ByVal Value As Document)
+        Set(ByVal Value As Fundamentals.Model.Document)
             _Document = Value
         End Set
     End Property
@@ -233,11 +233,16 @@ Public Class OutlookDocumentAttachmentClass
         ''' choices.
         ''' </summary>
         First = -1
+        None = -1 ' another name of First: the lower bound, no action chosen
         AttachToEmail
         SameLocationAsEmail
         NewVersionToDocument
         OtherLocation
         Last
+        ''' <summary>A composed PDF that becomes a new document in the read-only AppData folder; no choice of the grid.</summary>
+        CreateNewDocumentInAppDataRO
+        ''' <summary>The attachment is left out of the import; no choice of the grid.</summary>
+        Ignore
     End Enum
 
     Public Property ActionType As AttachmentActionType
@@ -291,14 +296,14 @@ Public Class OutlookDocumentAttachmentClass
         End Get
     End Property
 
-    Public Property ParentDocument As Document
-        Set(value As Document)
+    Public Property ParentDocument As Fundamentals.Model.Document
+        Set(value As Fundamentals.Model.Document)
             _ParentDocument = value
         End Set
         Get
             If _ParentDocument Is Nothing Then
                 If ActionType = AttachmentActionType.NewVersionToDocument AndAlso Not ParentNode Is Nothing AndAlso TypeOf ParentNode Is GartaNia.Fundamentals.Model.Nodes.Document Then
-                    Dim doc As Document
+                    Dim doc As Fundamentals.Model.Document
                     Try
                         doc = ImportWizardCache.GetTargetDocumentById(ParentNode.Id)
                         _ParentDocument = doc

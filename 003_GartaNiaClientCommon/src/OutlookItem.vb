@@ -8,7 +8,7 @@ Imports GartaNia.Fundamentals.Model.MetaForms
 Imports GartaNia.Functions
 
 Public MustInherit Class OutlookItem
-    Private _CustomFields As Dictionary(Of String, Field)
+    Private _CustomFields As Dictionary(Of String, Fundamentals.Model.MetaForms.Field)
 
     Public Sub New(ByVal parentItem As OutlookItem)
         Me.New
@@ -25,7 +25,7 @@ Public MustInherit Class OutlookItem
         _Id = Guid.NewGuid.ToString
     End Sub
 
-    Public ReadOnly Property CustomFields As Dictionary(Of String, Field)
+    Public ReadOnly Property CustomFields As Dictionary(Of String, Fundamentals.Model.MetaForms.Field)
         Get
             ' Built lazily; after ClearCustomFields the next read rebuilds the dictionary from the
             ' cache and DocumentType.
@@ -43,7 +43,7 @@ Public MustInherit Class OutlookItem
 
         ' Every item gets a "conversation" field, even when the design does not define one.
         If Not fromCache.ContainsKey("conversation") Then
-            Dim fld As Field = Field.Create(MyApplication.Provider)
+            Dim fld As Fundamentals.Model.MetaForms.Field = Fundamentals.Model.MetaForms.Field.Create(MyApplication.Provider)
             fld.Type = Fundamentals.Enums.Designer.BaseFieldType.Conversation
             fld.Name = "conversation"
             fld.Label = "conversation"
@@ -53,7 +53,7 @@ Public MustInherit Class OutlookItem
         ' The copy uses a case-insensitive comparer, so "Conversation" and "conversation" find the
         ' same field. Keys from the cache that differ only by case make this constructor throw
         ' ArgumentException.
-        _CustomFields = New Dictionary(Of String, Field)(fromCache, StringComparer.CurrentCultureIgnoreCase)
+        _CustomFields = New Dictionary(Of String, Fundamentals.Model.MetaForms.Field)(fromCache, StringComparer.CurrentCultureIgnoreCase)
     End Sub
 
     Private _Parent As OutlookItem
@@ -262,12 +262,12 @@ Public Class OutlookLocation
         Dim form As Model.MetaForms.Form = MetaFormCache.MetaForm(MyApplication.Provider, docType.DesignId)
         If form.IsNewDesign Then
             Dim newDoc As Model.Document = SharedDocument
-            Dim formDesign As UserInterface.Designer.DocumentFormDesign
+            Dim formDesign As Client.UserInterface.Designer.DocumentFormDesign
             Try
                 Windows.Forms.Cursor.Current = Cursors.WaitCursor
                 newDoc.CheckOutToId = 0
                 newDoc.Type = Fundamentals.Enums.DocumentType.Standard
-                formDesign = New UserInterface.Designer.DocumentFormDesign(ResultDoc, form, True, , True, True) With {
+                formDesign = New Client.UserInterface.Designer.DocumentFormDesign(ResultDoc, form, True, , True, True) With {
                     .UseSaveLabelForCreateButton = True
                 }
             Finally
@@ -335,14 +335,14 @@ Public Class OutlookLocation
         ' Only files and file folders are checked; every other node type is reported as present.
         Select Case location.NodeType
             Case Fundamentals.Enums.NodeType.File
-                Dim targFileFolder As TargetFileFolder = ImportWizardCache.GetTargetFileById(location.Id)
+                Dim targFileFolder As Fundamentals.Model.File = ImportWizardCache.GetTargetFileById(location.Id)
                 If targFileFolder Is Nothing Then
                     MyApplication.MsgBox(Label.GetLabel("@importemail_destinationfilewasnotfound"), MsgBoxStyle.Critical,
                                                          Label.GetLabel("@general_gartania"), Nothing, "")
                     Return False
                 End If
             Case Fundamentals.Enums.NodeType.FileFolder
-                Dim targFileFolder As TargetFileFolder = ImportWizardCache.GetTargetFileFolderById(location.Id)
+                Dim targFileFolder As Fundamentals.Model.FileFolder = ImportWizardCache.GetTargetFileFolderById(location.Id)
                 If targFileFolder Is Nothing Then
                     ' A missing pictures folder gets its own message; any other folder type gets
                     ' the general one.

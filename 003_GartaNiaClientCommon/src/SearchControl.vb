@@ -80,9 +80,9 @@ Public Class SearchControl : Implements GartaNia.Client.UserInterface.Forms.IHot
         End If
     End Sub
 
-    Public Sub SetHotKeys() Implements UserInterface.Forms.IHotKeysDefinable.SetHotKeys
+    Public Sub SetHotKeys() Implements Client.UserInterface.Forms.IHotKeysDefinable.SetHotKeys
         ' Only the tooltip is updated; the key itself is caught in SearchControl_KeyDown.
-        UserInterface.Forms.HotKeysManager.RewriteToolTipByActionWithoutSetShortcut(SearchButton.MainButton, Fundamentals.Model.HotKeys.HotKey.HotKeyAction.PrimaryControlSearchSearchBtn)
+        Client.UserInterface.Forms.HotKeysManager.RewriteToolTipByActionWithoutSetShortcut(SearchButton.MainButton, Fundamentals.Model.HotKeys.HotKey.HotKeyAction.PrimaryControlSearchSearchBtn)
     End Sub
 
     Private Sub AddSubItems()

@@ -4,7 +4,7 @@ Imports DevComponents.DotNetBar
 
 
 Public Class SearchUserControl
-    Implements UserInterface.Forms.IHotKeysDefinable
+    Implements Client.UserInterface.Forms.IHotKeysDefinable
 
     Public Event SearchButtonClick(ByVal sender As Object, ByVal e As System.EventArgs)
     ''' <summary>
@@ -85,7 +85,7 @@ Public Class SearchUserControl
 
     End Function
 
-    Public Sub SetHotKeys() Implements UserInterface.Forms.IHotKeysDefinable.SetHotKeys
+    Public Sub SetHotKeys() Implements Client.UserInterface.Forms.IHotKeysDefinable.SetHotKeys
         HotKeysManager.RewriteToolTipByActionWithoutSetShortcut(FileLocationTitleNumberButtonX, Fundamentals.Model.HotKeys.HotKey.HotKeyAction.Search)
     End Sub
 

@@ -285,8 +285,8 @@ Public Class Database
 
             Dim result As Boolean
             ' TryParse accepts only "True" or "False" in any case. Other values, such as an
-            ' Integer 1, go to Convert.ToBoolean, which maps nonzero numbers to True. The text "1"
-            ' makes Convert.ToBoolean throw, so it returns nullDefault.
+            ' Integer 1, go to System.Convert.ToBoolean, which maps nonzero numbers to True. The text "1"
+            ' makes System.Convert.ToBoolean throw, so it returns nullDefault.
             If Boolean.TryParse(str, result) Then
                 Null2Bool = result
                 Exit Function
@@ -407,7 +407,7 @@ Public Class Database
                 End If
             End If
 
-            ' Reached for text such as "2.6", which makes Convert.ToInt64 throw, or for non-string
+            ' Reached for text such as "2.6", which makes System.Convert.ToInt64 throw, or for non-string
             ' values such as a Double 2.6, which rounds to 3. Failures return nullDefault.
             Try
                 Null2Lng = System.Convert.ToInt64(value)
@@ -436,7 +436,7 @@ Public Class Database
 
             Dim result As Integer
             ' Integer.TryParse rejects "3.7" and any number outside the Integer range. Such values
-            ' fall through to Convert.ToInt32 below.
+            ' fall through to System.Convert.ToInt32 below.
             If Integer.TryParse(str, result) Then
                 ' A parsed zero is treated like NULL: Null2Int("0", -1) returns -1.
                 If result = 0 Then
@@ -521,7 +521,7 @@ Public Class Database
         ''' <param name="NullDefault">Default value to return if the value is null</param>
         ''' <returns></returns>
         Public Shared Function Empty2Long(Value As String, Optional NullDefault As Integer = 0) As Long
-            ' Only empty text or Nothing uses the default. Bad text makes Convert.ToInt64 throw a
+            ' Only empty text or Nothing uses the default. Bad text makes System.Convert.ToInt64 throw a
             ' FormatException or an OverflowException.
             If Value = "" Then
                 Empty2Long = NullDefault

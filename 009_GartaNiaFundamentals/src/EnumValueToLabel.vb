@@ -1895,7 +1895,7 @@ Public Class EnumValueToLabel
         Dim labelAlias1 As String = System.Enum.GetName(enumValue.GetType, enumValue)
         ' Attribute.GetCustomAttribute returns Nothing when the member carries no LabelAttribute.
         ' The member name is then returned instead of a translated text.
-        Dim labelAttribute As LabelAttribute = Attribute.GetCustomAttribute(enumValue.GetType.GetField(labelAlias1), GetType(Fundamentals.LabelAttribute))
+        Dim labelAttribute As LabelAttribute = Attribute.GetCustomAttribute(enumValue.GetType.GetField(labelAlias1), GetType(Global.GartaNia.LabelAttribute))
         If labelAttribute IsNot Nothing Then
             Return Label.GetLabel(labelAttribute.LabelAlias)
         Else
@@ -1916,7 +1916,7 @@ Public Class EnumValueToLabel
         ' return Nothing, and GetField then throws. A member with no LabelAttribute gives its
         ' name, except NodeType.Abstract, which gives an empty text.
         Dim labelAlias As String = System.Enum.GetName(enumValue.GetType, enumValue)
-        Dim labelAttribute As LabelAttribute = Attribute.GetCustomAttribute(enumValue.GetType.GetField(labelAlias), GetType(Fundamentals.LabelAttribute))
+        Dim labelAttribute As LabelAttribute = Attribute.GetCustomAttribute(enumValue.GetType.GetField(labelAlias), GetType(Global.GartaNia.LabelAttribute))
         If labelAttribute IsNot Nothing Then
             Return Label.GetLabel(labelAttribute.LabelAlias)
         Else

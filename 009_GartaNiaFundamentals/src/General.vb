@@ -65,7 +65,7 @@ Public Class General
 
         Dim d As Double
         ' Parsed via Double, so only about 15 significant digits survive, and values above the
-        ' Decimal range make Convert.ToDecimal throw OverflowException. NumberStyles.Any accepts
+        ' Decimal range make System.Convert.ToDecimal throw OverflowException. NumberStyles.Any accepts
         ' thousands separators: "1,5" parses as 15.
         If Double.TryParse(s, Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture, d) Then
             If d = 0 Then

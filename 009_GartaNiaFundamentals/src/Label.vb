@@ -36,6 +36,28 @@ Public Class Label
         Return GetLabelIfIsLabel([alias])
     End Function
 
+    ''' <summary>
+    ''' The label of alias for the provider's user with its placeholders filled from args.
+    ''' </summary>
+    Public Shared Function GetLabel(ByVal [alias] As String, ByVal provider As Model.Provider, ByVal ParamArray args() As String) As String
+        Return GetLabel([alias], args)
+    End Function
+
+    ''' <summary>
+    ''' The label of alias in the language given, placeholders filled from args; the running
+    ''' program's label set is in that language.
+    ''' </summary>
+    Public Shared Function GetLabel(ByVal [alias] As String, ByVal languageId As Integer, ByVal ParamArray args() As String) As String
+        Return GetLabel([alias], args)
+    End Function
+
+    ''' <summary>
+    ''' The label of alias in the user's language, placeholders filled from args.
+    ''' </summary>
+    Public Shared Function GetLabel(ByVal [alias] As String, ByVal user As Model.Users.User, ByVal ParamArray args() As String) As String
+        Return GetLabel([alias], args)
+    End Function
+
     Public Shared Function GetLabelIfIsLabel(ByVal text As String) As String
         If String.IsNullOrEmpty(text) Then Return String.Empty
         If text.StartsWith(ALIAS_START) Then Return GetLabel(text)

@@ -37,12 +37,6 @@ Public Partial Class AddinModule
     'Cache Clean properties
     Private CleanCacheBackgroundWorker As System.ComponentModel.BackgroundWorker = New System.ComponentModel.BackgroundWorker()
 
-    ''' <summary>
-    ''' These are message ids passed to SendMessage. Each must stay distinct from the other message
-    ''' ids the module uses.
-    ''' </summary>
-    Public Const ENABLE_SAVETODNBUTTON_MESSAGE As Integer = 2039
-    Public Const SHOW_PHRASE_LIBRARY As Integer = 2042
     Public FORM_ADDED_AND_STARTED As Boolean = False
     Public FORM_ADDED As Boolean = False
     Public IsPhraseLibraryLoaded As Boolean = False

@@ -12,7 +12,6 @@ Imports Word = Microsoft.Office.Interop.Word
 Imports PowerPoint = Microsoft.Office.Interop.PowerPoint
 Imports Visio = Microsoft.Office.Interop.Visio
 Imports MSProject = Microsoft.Office.Interop.MSProject
-Imports Interop = AlriRexEngine.Engine
 Imports Microsoft.Office.Core
 Imports AlriRexEngine
 Imports GartaNia.Client.UserInterface.OneDrive
@@ -21,23 +20,6 @@ Imports AddinExpress.XL
 Partial Public Class AddinModule
     Inherits ADXAddinModule
 
-    Public Const INIT_MESSAGE As Integer = 2024
-    Public Const RUN_MESSAGE As Integer = 2025
-    Public Const SHOW_MESSAGE As Integer = 2026
-    Public Const HIDE_MESSAGE As Integer = 2027
-    Public Const REFRESH_RIBBON_MESSAGE As Integer = 2028
-    Public Const HIDE_OUTLOOK_RIBBONS_MESSAGE As Integer = 2029
-    Public Const SHOW_RIBBON_MESSAGE As Integer = 2033
-    Public Const ErrorLoadingDNButton_VISIBLE_MESSAGE As Integer = 2034
-    Public Const SHOW_BUTTONS_DEPENDING_ON_SETTING_MESSAGE As Integer = 2036
-    Public Const SET_OFFICE2007_ICON_MESSAGE As Integer = 2037
-    Public Const CHECK_IS_OFFICE2007_MESSAGE As Integer = 2038
-    Public Const ENABLE_SAVETODNBUTTON_MESSAGE As Integer = 2039
-    Public Const CONNECTION_CHECK_MESSAGE As Integer = 2040
-    Public Const SHOW_CONNECTING_MESSAGE As Integer = 2041
-    Public Const SHOW_PHRASE_LIBRARY As Integer = 2042
-    Public Const SHOW_SIGNING As Integer = 2044
-    Public Const SHOW_EMAIL_INFORMATION_MESSAGE As Integer = 2047
 
     Private Sub PhraseLibraryAdxRibbonButton_OnClick(sender As Object, control As IRibbonControl, pressed As Boolean) Handles PhraseLibraryAdxRibbonButton.OnClick
 
@@ -63,7 +45,7 @@ Partial Public Class AddinModule
                 If ex.InnerException IsNot Nothing AndAlso ex.InnerException.ToString.Contains("WebService.PerformAuthentication") _
                         AndAlso ex.InnerException.ToString.Contains("UserNotFoundException") Then
                     Track("StartCheckProcess called: PhraseLibraryAdxRibbonButton_OnClick")
-                    InteropInstance.StartCheckProcess(Interop.ConnectionCheckMode.ConnectionCheckModeSync)
+                    InteropInstance.StartCheckProcess(Engine.ConnectionCheckMode.Sync)
 
                 ElseIf ex.InnerException IsNot Nothing AndAlso TypeOf (ex.InnerException) Is System.ServiceModel.EndpointNotFoundException OrElse
                     ex.ToString.Contains("The web service call encountered a Communication exception") OrElse ex.ToString.Contains("GartaNiaWcfService.ServiceSoap") Then
@@ -439,7 +421,7 @@ Partial Public Class AddinModule
                             If ex.InnerException IsNot Nothing AndAlso ex.InnerException.ToString.Contains("WebService.PerformAuthentication") _
                                 AndAlso ex.InnerException.ToString.Contains("UserNotFoundException") Then
                                 Track("StartCheckProcess called: UserNotFoundException")
-                                InteropInstance.StartCheckProcess(Interop.ConnectionCheckMode.ConnectionCheckModeSync)
+                                InteropInstance.StartCheckProcess(Engine.ConnectionCheckMode.Sync)
                             End If
 
                         Finally
@@ -456,7 +438,7 @@ Partial Public Class AddinModule
                     ' The pointer holds one Int32, where non-zero means true. It is freed at the
                     ' end of this branch, so each block must come from AllocHGlobal and must be
                     ' read only once.
-                    Dim IntPtr As IntPtr = Interop.UsageIntPtr
+                    Dim IntPtr As IntPtr = Engine.UsageIntPtr
                     Dim Usage As Boolean = Runtime.InteropServices.Marshal.ReadInt32(IntPtr) <> 0
                     Track("AddinModule_OnSendMessage. SHOW_RIBBON_MESSAGE, Usage = " & Usage.ToString())
                     If Me.GartaNiaRibbon IsNot Nothing Then
@@ -474,12 +456,12 @@ Partial Public Class AddinModule
                     End If
                     Marshal.FreeHGlobal(IntPtr)
                 Case ErrorLoadingDNButton_VISIBLE_MESSAGE
-                    Dim IntPtr As IntPtr = Interop.ErrorButtonIntPtr
+                    Dim IntPtr As IntPtr = Engine.ErrorButtonIntPtr
                     Dim ErrorButtonVisible As Boolean = Runtime.InteropServices.Marshal.ReadInt32(IntPtr) <> 0
                     ErrorLoadingDNButton.Visible = ErrorButtonVisible
                     Marshal.FreeHGlobal(IntPtr)
                 Case SHOW_BUTTONS_DEPENDING_ON_SETTING_MESSAGE
-                    Dim IntPtr As IntPtr = Interop.ShowButtonsDependingOnSettingIntPtr
+                    Dim IntPtr As IntPtr = Engine.ShowButtonsDependingOnSettingIntPtr
                     Dim ShowButtonsDependingOnSetting As Boolean = Runtime.InteropServices.Marshal.ReadInt32(IntPtr) <> 0
                     Track("AddinModule_OnSendMessage. SHOW_BUTTONS_DEPENDING_ON_SETTING_MESSAGE, Usage = " & ShowButtonsDependingOnSetting.ToString())
 
@@ -530,13 +512,13 @@ Partial Public Class AddinModule
                     End If
                     Marshal.FreeHGlobal(IntPtr)
                 Case SHOW_EMAIL_INFORMATION_MESSAGE
-                    Dim IntPtr As IntPtr = Interop.ShowEmailInformationButtonIntPrt
+                    Dim IntPtr As IntPtr = Engine.ShowEmailInformationButtonIntPrt
                     Dim ShowEmailInformation As Boolean = Runtime.InteropServices.Marshal.ReadInt32(IntPtr) <> 0
                     Me.EmailInformationRibbonButton.Visible = ShowEmailInformation
                     Me.EmailInformationAdxRibbonButton.Visible = ShowEmailInformation
                     Marshal.FreeHGlobal(IntPtr)
                 Case SET_OFFICE2007_ICON_MESSAGE
-                    Dim IntPtr As IntPtr = Interop.SetOffice2007IconIntPtr
+                    Dim IntPtr As IntPtr = Engine.SetOffice2007IconIntPtr
                     ' The Int32 is cast straight to ADXRibbonXControlSize, so the sender must
                     ' write a value defined by that enum.
                     Dim ControlSize As ADXRibbonXControlSize = CType(Runtime.InteropServices.Marshal.ReadInt32(IntPtr), ADXRibbonXControlSize)
@@ -555,10 +537,10 @@ Partial Public Class AddinModule
 
                     Try
                         Track("AddinModule_OnSendMessage. e.Message = CONNECTION_CHECK_MESSAGE")
-                        Dim IntPtr As IntPtr = Interop.ConnectionCheckAsyncIntPtr
-                        Dim ConnectionCheckAsync As Interop.ConnectionCheckMode = CType(Runtime.InteropServices.Marshal.ReadInt32(IntPtr), Interop.ConnectionCheckMode)
-                        If ConnectionCheckAsync = Interop.ConnectionCheckMode.ConnectionCheckModeAsyncLogged OrElse
-                            ConnectionCheckAsync = Interop.ConnectionCheckMode.ConnectionCheckModeAsyncTask Then
+                        Dim IntPtr As IntPtr = Engine.ConnectionCheckAsyncIntPtr
+                        Dim ConnectionCheckAsync As Engine.ConnectionCheckMode = CType(Runtime.InteropServices.Marshal.ReadInt32(IntPtr), Engine.ConnectionCheckMode)
+                        If ConnectionCheckAsync = Engine.ConnectionCheckMode.Async OrElse
+                            ConnectionCheckAsync = Engine.ConnectionCheckMode.ManualAsync Then
 
                             Track("AddinModule_OnSendMessage. e.Message = CONNECTION_CHECK_MESSAGE, Async = TRUE")
                             ' Async modes run the check on a new STA thread so the host's thread
@@ -605,7 +587,7 @@ Partial Public Class AddinModule
             If ex.InnerException IsNot Nothing AndAlso ex.InnerException.ToString.Contains("WebService.PerformAuthentication") _
             AndAlso ex.InnerException.ToString.Contains("UserNotFoundException") Then
                 Track("StartCheckProcess called: UserNotFoundException 2")
-                InteropInstance.StartCheckProcess(Interop.ConnectionCheckMode.ConnectionCheckModeSync)
+                InteropInstance.StartCheckProcess(Engine.ConnectionCheckMode.Sync)
 
             ElseIf Engine.Provider IsNot Nothing Then
                 Fundamentals.Model.Log.LogException.LogFromOutlook(Engine.Provider, ex.ToString(), True)
@@ -613,8 +595,8 @@ Partial Public Class AddinModule
 
             ' This runs independently of the branch above, so an authentication failure that is
             ' also a communication exception triggers both.
-            If Interop.ConnectionCheck.IsCommunicationException(ex) Then
-                Interop.ConnectionCheck.ConnectionLost()
+            If Engine.ConnectionCheck.IsCommunicationException(ex) Then
+                Engine.ConnectionCheck.ConnectionLost()
             End If
         End Try
         ' Every message except SHOW_CONNECTING_MESSAGE ends here. For messages other than

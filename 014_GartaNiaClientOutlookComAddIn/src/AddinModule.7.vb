@@ -12,7 +12,6 @@ Partial Public Class AddinModule
 	Inherits ADXAddinModule
 
 #Region "Fields"
-	Public Const REFRESH_RIBBON_MESSAGE As Integer = 2028
 
 #End Region
 
@@ -44,6 +43,21 @@ Partial Public Class AddinModule
 #End Region
 
 #Region "Private functions"
+
+	''' <summary>
+	''' Sets the save button of the active document before the checked-out list is consulted: a
+	''' read-only document offers to save a copy in GartaNia, any other document to save it, with
+	''' the save image. A checked-out match found afterwards changes caption and image again.
+	''' </summary>
+	Private Sub DefineRibbonButtons(isReadOnly As Boolean, documentPath As String)
+		Track("DefineRibbonButtons " & documentPath & " read-only: " & isReadOnly.ToString())
+		If isReadOnly Then
+			SaveToDNButton.Caption = Label.GetLabel("@General_SaveCopyinGartaNia")
+		Else
+			SaveToDNButton.Caption = Label.GetLabel("@outlookwizard_saveingartania")
+		End If
+		SaveToDNButton.Image = 1
+	End Sub
 
 	''' <summary>
 	''' Fills the ribbon flags for the document in Context. When Engine.Provider is Nothing it
@@ -366,7 +380,7 @@ Partial Public Class AddinModule
 
 	Private Sub VerifyShowingCheckinDialog()
 		Dim isReadOnly As Boolean = False
-		Dim test As Document2Map = GetCurrentDocument(Nothing, isReadOnly)
+		Dim test As MostRecentlyUsedDocument = GetCurrentDocument(Nothing, isReadOnly)
 
 		If Not (test Is Nothing) Then
 			' The dialog runs on its own STA thread, since Windows Forms requires STA. The
@@ -380,7 +394,7 @@ Partial Public Class AddinModule
 
 	Private Sub VerifyShowingSigningForm()
 		Dim isReadOnly As Boolean = False
-		Dim test As Document2Map = GetCurrentDocument(Nothing, isReadOnly)
+		Dim test As MostRecentlyUsedDocument = GetCurrentDocument(Nothing, isReadOnly)
 
 		If Not (test Is Nothing) Then
 			Dim threadForm = New System.Threading.Thread(AddressOf ShowSigningFormDirectlyFromAddin)
@@ -533,6 +547,40 @@ Partial Public Class AddinModule
 						e.Value = ImageList_32x32.Images(1)
 					End If
 
+			End Select
+
+			AssertButtonsByCSVDocument(e.Context)
+
+		Catch ex As Exception
+
+		End Try
+
+	End Sub
+#End Region
+
+#Region "SigningAdxRibbonButton Events"
+	''' <summary>
+	''' The signing button shows where DefineRibbonButtonsVisibility finds the document signable
+	''' (a template being edited), and not while its signing pane is shown.
+	''' </summary>
+	Private Sub SigningAdxRibbonButton_PropertyChanging(sender As Object, e As ADXRibbonPropertyChangingEventArgs) Handles SigningAdxRibbonButton.PropertyChanging
+
+		If Engine.Provider Is Nothing Then Return
+
+		Try
+
+			Select Case e.PropertyType
+				Case ADXRibbonControlPropertyType.Visible
+					Dim finishEditingVisible As Boolean = False
+					Dim switchToEditVisible As Boolean = False
+					Dim saveInGartaNiaVisible As Boolean = False
+					Dim templateDocumentEditing As Boolean = False
+					Dim agendaDocumentEditing As Boolean = False
+					Dim SigningVisible As Boolean = False
+					Dim IsReadOnlyFile As Boolean = False
+					DefineRibbonButtonsVisibility(e.Context, finishEditingVisible, switchToEditVisible, saveInGartaNiaVisible, templateDocumentEditing, agendaDocumentEditing, SigningVisible, IsReadOnlyFile)
+
+					e.Value = SigningVisible AndAlso Not IsSigningShown
 			End Select
 
 			AssertButtonsByCSVDocument(e.Context)

@@ -14,7 +14,6 @@ Imports System.Runtime.InteropServices
 Partial Public Class AddinModule
     Inherits ADXAddinModule
 
-    Public Const SHOW_BUTTONS_DEPENDING_ON_SETTING_MESSAGE As Integer = 2036
 
 #Region "Button events"
 
@@ -157,7 +156,7 @@ Partial Public Class AddinModule
         Try
             Dim documentId As Integer = GetCurrentDocumentId()
             If documentId = 0 Then Return
-            Dim loadedDocument As Document = Document.LoadById(MyApplication.Provider, documentId)
+            Dim loadedDocument As GartaNia.Fundamentals.Model.Document = GartaNia.Fundamentals.Model.Document.LoadById(MyApplication.Provider, documentId)
 
             If loadedDocument IsNot Nothing Then
 
@@ -221,7 +220,7 @@ Partial Public Class AddinModule
         End If
 
         Dim dr As DialogResult
-        Dim doc As Document = Document.LoadById(MyApplication.Provider, GetCurrentDocument.Document.Id, False, True)
+        Dim doc As GartaNia.Fundamentals.Model.Document = GartaNia.Fundamentals.Model.Document.LoadById(MyApplication.Provider, GetCurrentDocument.Document.Id, False, True)
         Dim hidePermissions As Boolean
         ' Permissions are hidden when the user lacks the permission with code
         ' SHOW_BUTTONS_DEPENDING_ON_SETTING_MESSAGE.
@@ -233,7 +232,7 @@ Partial Public Class AddinModule
         ' flag here.
         Do While ActionBase.TempIsNeedToReopenProperties
             If dr = Windows.Forms.DialogResult.OK Then
-                Dim doc1 As Document = Document.LoadById(MyApplication.Provider, GetCurrentDocument.Document.Id, False, True)
+                Dim doc1 As GartaNia.Fundamentals.Model.Document = GartaNia.Fundamentals.Model.Document.LoadById(MyApplication.Provider, GetCurrentDocument.Document.Id, False, True)
                 hidePermissions = Not CommonFunctions.DocumentPermission(GetCurrentDocumentId()).HasPermission(SHOW_BUTTONS_DEPENDING_ON_SETTING_MESSAGE)
                 dr = CommonDocumentAction.Document_Edit(doc1, Nothing, 0, False, hidePermissions, Nothing, True, False)
             ElseIf dr = Windows.Forms.DialogResult.Cancel Then
@@ -254,7 +253,7 @@ Partial Public Class AddinModule
         If documentId = 0 Then Exit Sub
 
         Try
-            Dim loadedDocument As Document = Document.LoadById(MyApplication.Provider, documentId)
+            Dim loadedDocument As GartaNia.Fundamentals.Model.Document = GartaNia.Fundamentals.Model.Document.LoadById(MyApplication.Provider, documentId)
 
             If loadedDocument IsNot Nothing Then
                 ' The Word document is saved before the checked-out file is looked for and
@@ -322,7 +321,7 @@ Partial Public Class AddinModule
     ''' "conversation" textbox field.
     ''' </summary>
     Public Function ConfigureAndGetCustomData(docTypeId As Integer) As Dictionary(Of String, Field)
-        Dim docType = DocumentType.LoadById(MyApplication.Provider, docTypeId)
+        Dim docType = GartaNia.Fundamentals.Model.DocumentType.LoadById(MyApplication.Provider, docTypeId)
         Dim fields = Functions.CustomFieldsCache.CustomFields(MyApplication.Provider, docType.DesignId)
         ' The key check uses the comparer of fields itself, not the case-insensitive one of
         ' the copy.

@@ -22,12 +22,6 @@ Imports DevComponents.DotNetBar
 Partial Public Class AddinModule
     Inherits AddinExpress.MSO.ADXAddinModule
 
-    'Define specific string that contain current user actions. Message that will be send from add-ins to reload ribbon
-    Public Const RUN_MESSAGE As Integer = 2025
-    'Show ribbon
-    Public Const SHOW_RIBBON_MESSAGE As Integer = 2033
-    Public Const SET_OFFICE2007_ICON_MESSAGE As Integer = 2037
-    Public Const OUTLOOK_EXPLORER_SELECTION_CHANGED_MESSAGE As Integer = 2045
 
 #Region "Properties"
 
@@ -58,10 +52,10 @@ Partial Public Class AddinModule
 
             Dim documentId As Integer = doc.RecordId
 
-            ' Any value other than No, not only Yes, is treated as deleted and hides the menu
+            ' Any value other than NotDeleted (in the recycle bin or deleted permanently) is treated as deleted and hides the menu
             ' items.
-            Dim isDeleted As YesNoType = Fundamentals.Model.Document.IsDeleted(Common.MyApplication.Provider, documentId)
-            If isDeleted <> YesNoType.No Then
+            Dim isDeleted As Fundamentals.Model.Document.TypeDelete = Fundamentals.Model.Document.IsDeleted(Common.MyApplication.Provider, documentId)
+            If isDeleted <> Fundamentals.Model.Document.TypeDelete.NotDeleted Then
                 ' 7331, message went off when moving into deleted files folder
                 ShowOrHideFinishEditingSubItems(False)
 
@@ -123,8 +117,8 @@ Partial Public Class AddinModule
 
 
             'Do not change the order of IF statements for signing, because BankID will never be called as the first item in the list (only NemID and Eletrical one are returned)
-            If HostType = AddinExpress.MSO.ADXOfficeHostApp.ohaWord AndAlso CommonFunctions.DocumentPermission(documentId).HasPermission([Function].EnableSigningOfDocuments) _
-                                            AndAlso CommonFunctions.DocumentPermission(documentId).HasPermission([Function].createPublishedDocument) Then
+            If HostType = AddinExpress.MSO.ADXOfficeHostApp.ohaWord AndAlso CommonFunctions.DocumentPermission(documentId).HasPermission(GartaNia.Fundamentals.Enums.Function.EnableSigningOfDocuments) _
+                                            AndAlso CommonFunctions.DocumentPermission(documentId).HasPermission(GartaNia.Fundamentals.Enums.Function.createPublishedDocument) Then
                 If doc.Extension.ToLower.Equals(".doc") OrElse doc.Extension.ToLower.Equals(".docx") OrElse doc.Extension.ToLower.Equals(".docm") Then
                     CheckSigningButtons(documentId)
                 End If
@@ -170,10 +164,10 @@ Partial Public Class AddinModule
     Private Sub CheckSigningButtons(ByVal documentId As Integer)
         If AllowedSigningTypes.Count > 0 Then
             If AllowedSigningTypes.Count = 1 Then
-                PublishAndSignAdxRibbonButton.Visible = CommonFunctions.DocumentPermission(documentId).HasPermission([Function].PublishAndRequestSigning)
+                PublishAndSignAdxRibbonButton.Visible = CommonFunctions.DocumentPermission(documentId).HasPermission(GartaNia.Fundamentals.Enums.Function.PublishAndRequestSigning)
                 PublishAndSignAdxRibbonMenu.Visible = False
             Else
-                PublishAndSignAdxRibbonMenu.Visible = CommonFunctions.DocumentPermission(documentId).HasPermission([Function].PublishAndRequestSigning)
+                PublishAndSignAdxRibbonMenu.Visible = CommonFunctions.DocumentPermission(documentId).HasPermission(GartaNia.Fundamentals.Enums.Function.PublishAndRequestSigning)
 
                 If PublishAndSignAdxRibbonMenu.Visible Then
                     For Each signType As SigningType In AllowedSigningTypes

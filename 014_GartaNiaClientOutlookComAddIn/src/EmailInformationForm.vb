@@ -93,7 +93,7 @@ Public Class EmailInformationForm
     End Property
     Private _EmailDestinationLog As DestinationLog
 
-    Private ReadOnly Property ParentFile As File
+    Private ReadOnly Property ParentFile As GartaNia.Fundamentals.Model.File
         Get
             ' A Nothing result is not cached, so a missing file is looked up again on each access.
             If _ParentFile Is Nothing Then
@@ -102,7 +102,7 @@ Public Class EmailInformationForm
             Return _ParentFile
         End Get
     End Property
-    Private _ParentFile As File
+    Private _ParentFile As GartaNia.Fundamentals.Model.File
 
 #End Region
 
@@ -138,20 +138,20 @@ Public Class EmailInformationForm
         Me.Close()
     End Sub
 
-    Private Function GetDestinationFile() As File
+    Private Function GetDestinationFile() As GartaNia.Fundamentals.Model.File
         Me.AddinModule.StartOperationLog()
 
         If Engine.Provider Is Nothing OrElse EmailDestinationLog Is Nothing Then
             Return Nothing
         End If
 
-        Dim DestinationFile As File = Nothing
+        Dim DestinationFile As GartaNia.Fundamentals.Model.File = Nothing
         Try
             ' A folder destination resolves to the case that owns the folder. Any other TableId
             ' leaves the file as Nothing.
             Select Case EmailDestinationLog.TableId
                 Case TableId.FileFolder
-                    Dim DestinationFileFolder As FileFolder = FileFolderCache.LoadFileFolderById(Engine.Provider, EmailDestinationLog.RecordId)
+                    Dim DestinationFileFolder As GartaNia.Fundamentals.Model.FileFolder = FileFolderCache.LoadFileFolderById(Engine.Provider, EmailDestinationLog.RecordId)
                     If DestinationFileFolder IsNot Nothing Then
                         DestinationFile = FileCache.LoadFileById(Engine.Provider, DestinationFileFolder.FileId)
                     End If
@@ -257,7 +257,7 @@ Public Class EmailInformationForm
         Try
             ' A document destination takes precedence over the case or folder it sits in.
             If EmailDestinationLog.DocumentId > 0 Then
-                Dim DestinationDocument As Document = GetDestinationDocument()
+                Dim DestinationDocument As GartaNia.Fundamentals.Model.Document = GetDestinationDocument()
 
                 Me.AddinModule.StartOperationLog()
                 ' For example, document number 123 gives "gartania:/LocateDocumentNumber=123".
@@ -266,13 +266,13 @@ Public Class EmailInformationForm
             Else
                 Select Case EmailDestinationLog.TableId
                     Case TableId.File
-                        Dim DestinationFile As File = GetDestinationFile()
+                        Dim DestinationFile As GartaNia.Fundamentals.Model.File = GetDestinationFile()
 
                         Me.AddinModule.StartOperationLog()
                         gartaniaAbsoluteLink = String.Format("gartania:/LocateCaseNumber={0}", DestinationFile.Number)
                         Me.AddinModule.WriteOperationLog("Create link to dno")
                     Case TableId.FileFolder
-                        Dim DestinationFileFolder As FileFolder = GetDestinationFileFolder()
+                        Dim DestinationFileFolder As GartaNia.Fundamentals.Model.FileFolder = GetDestinationFileFolder()
 
                         Me.AddinModule.StartOperationLog()
                         gartaniaAbsoluteLink = String.Format("gartania:/LocateFolderId={0}", DestinationFileFolder.Id)
@@ -290,14 +290,14 @@ Public Class EmailInformationForm
         Return gartaniaAbsoluteLink
     End Function
 
-    Private Function GetDestinationFileFolder() As FileFolder
+    Private Function GetDestinationFileFolder() As GartaNia.Fundamentals.Model.FileFolder
         Me.AddinModule.StartOperationLog()
 
         If Engine.Provider Is Nothing OrElse EmailDestinationLog Is Nothing Then
             Return Nothing
         End If
 
-        Dim DestinationFileFolder As FileFolder = Nothing
+        Dim DestinationFileFolder As GartaNia.Fundamentals.Model.FileFolder = Nothing
         Try
             DestinationFileFolder = FileFolderCache.LoadFileFolderById(Engine.Provider, EmailDestinationLog.RecordId)
         Catch ex As Exception
@@ -311,7 +311,7 @@ Public Class EmailInformationForm
         Return DestinationFileFolder
     End Function
 
-    Private Function GetDestinationDocument() As Document
+    Private Function GetDestinationDocument() As GartaNia.Fundamentals.Model.Document
         Me.AddinModule.StartOperationLog()
 
         ' Returns Nothing when no document is recorded (DocumentId zero or negative).
@@ -319,7 +319,7 @@ Public Class EmailInformationForm
             Return Nothing
         End If
 
-        Dim Document As Document = Nothing
+        Dim Document As GartaNia.Fundamentals.Model.Document = Nothing
         Try
             Document = DocumentCache.LoadDocumentById(Engine.Provider, EmailDestinationLog.DocumentId)
         Catch ex As Exception

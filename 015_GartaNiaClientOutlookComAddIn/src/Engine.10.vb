@@ -102,7 +102,7 @@ Partial Public Class Engine
 
             Catch ex As Exception
                 MsgBox_OldStyle(label.GetLabel("@General_DocumentCannotBeSaved"), MsgBoxStyle.OkOnly, Nothing)
-                LogException.LogFromOutlook(Provider, ex.ToString(), True)
+                GartaNia.Fundamentals.Model.Log.LogException.LogFromOutlook(Provider, ex.ToString(), True)
                 Return ""
             End Try
             Track("Saved")
@@ -139,7 +139,7 @@ Partial Public Class Engine
                             Track("Match found: " & mru.CheckOutPath)
                             ' The home-folder copy overwrites the checked-out file, and that
                             ' file's folder becomes the folder handed to GetPathForDocument.
-                            File.Copy(temporaryTargetPath, mru.CheckOutPath, True)
+                            System.IO.File.Copy(temporaryTargetPath, mru.CheckOutPath, True)
 
                             effectivePathToDocument = Path.GetDirectoryName(mru.CheckOutPath)
                             Track("EffectivePathToDocument: " & effectivePathToDocument)
@@ -183,7 +183,7 @@ Partial Public Class Engine
             Catch ex As Exception
 
                 Track("Ups! The document is probably readonly, but Excel thinks it is not!")
-                LogException.LogFromOutlook(Provider, ex.ToString(), True)
+                GartaNia.Fundamentals.Model.Log.LogException.LogFromOutlook(Provider, ex.ToString(), True)
 
                 Try
                     excelApp.ActiveWorkbook.SaveAs(temporaryTargetPath, excelApp.ActiveWorkbook.FileFormat,
@@ -193,7 +193,7 @@ Partial Public Class Engine
 
                 Catch ex2 As Exception
                     MsgBox_OldStyle(Label.GetLabel("@General_DocumentCannotBeSaved"), MsgBoxStyle.OkOnly, Nothing)
-                    LogException.LogFromOutlook(Provider, ex2.ToString(), True)
+                    GartaNia.Fundamentals.Model.Log.LogException.LogFromOutlook(Provider, ex2.ToString(), True)
                     Return ""
                 End Try
 
@@ -336,7 +336,7 @@ Partial Public Class Engine
                             Track("****************************")
                             If checkOutFileName.ToLower.Equals(sourceFileName.ToLower) Then
                                 Track("Match found: " & mru.CheckOutPath)
-                                File.Copy(targetPathTemp, mru.CheckOutPath, True)
+                                System.IO.File.Copy(targetPathTemp, mru.CheckOutPath, True)
 
                                 effectivePathToDocument = Path.GetDirectoryName(mru.CheckOutPath)
                                 Track("EffectivePathToDocument: " & effectivePathToDocument)
@@ -366,7 +366,7 @@ Partial Public Class Engine
 
         Catch ex As Exception
             MsgBox_OldStyle(label.GetLabel("@General_DocumentCannotBeSaved"), MsgBoxStyle.OkOnly, Nothing)
-            LogException.LogFromOutlook(Provider, ex.ToString(), True)
+            GartaNia.Fundamentals.Model.Log.LogException.LogFromOutlook(Provider, ex.ToString(), True)
             Return ""
         End Try
 
@@ -466,7 +466,7 @@ Partial Public Class Engine
 
             Catch ex As Exception
                 MsgBox_OldStyle(label.GetLabel("@General_DocumentCannotBeSaved"), MsgBoxStyle.OkOnly, Nothing)
-                LogException.LogFromOutlook(Provider, ex.ToString(), True)
+                GartaNia.Fundamentals.Model.Log.LogException.LogFromOutlook(Provider, ex.ToString(), True)
                 Return ""
             End Try
 
@@ -513,7 +513,7 @@ Partial Public Class Engine
                 effectivePathToDocument = activePresentation.Path
             Catch ex As Exception
                 MsgBox_OldStyle(label.GetLabel("@General_DocumentCannotBeSaved"), MsgBoxStyle.OkOnly, Nothing)
-                LogException.LogFromOutlook(Provider, ex.ToString(), True)
+                GartaNia.Fundamentals.Model.Log.LogException.LogFromOutlook(Provider, ex.ToString(), True)
                 Return ""
             End Try
         End If

@@ -99,7 +99,7 @@ Partial Public Class Engine
                             Track("Match found: " & Doc.CheckOutPath)
                             ' The new save overwrites the checked-out file, so the checked-out
                             ' path holds the edits and becomes the folder that is reported.
-                            File.Copy(FileName, Doc.CheckOutPath, True)
+                            System.IO.File.Copy(FileName, Doc.CheckOutPath, True)
                             EffectivePathToDocument = IO.Path.GetDirectoryName(Doc.CheckOutPath)
                             Track("EffectivePathToDocument: " & EffectivePathToDocument)
                             Exit For
@@ -210,7 +210,7 @@ Partial Public Class Engine
                         ' receives the home-directory copy.
                         If DocFileName.ToLower.Equals(SourceFileName.ToLower) Then
                             Track("Match found: " & Doc.CheckOutPath)
-                            File.Copy(FileNameOfProjectDocument, Doc.CheckOutPath, True)
+                            System.IO.File.Copy(FileNameOfProjectDocument, Doc.CheckOutPath, True)
                             EffectivePathToDocument = IO.Path.GetDirectoryName(Doc.CheckOutPath)
                             Track("EffectivePathToDocument: " & EffectivePathToDocument)
                             Exit For

@@ -139,7 +139,7 @@ Partial Public Class Engine
                         ' A matching agenda item ends the search with False unless
                         ' includingAgendaItems is set. Later entries with the same path are not
                         ' looked at.
-                        If Not includingAgendaItems AndAlso (mrud.AgendaItemId > 0 OrElse mrud.DocumentType = DocumentType.AgendaItem) Then Return False
+                        If Not includingAgendaItems AndAlso (mrud.AgendaItemId > 0 OrElse mrud.DocumentType = GartaNia.Fundamentals.Enums.DocumentType.AgendaItem) Then Return False
                         documentId = mrud.RecordId
                         useAsSource = mrud.UseAsSource
                         Return True
@@ -202,7 +202,7 @@ Partial Public Class Engine
                     End If
                     If String.IsNullOrEmpty(recordStringForCheck) Then Continue For
                     If recordStringForCheck.Equals(path.ToLower) Then
-                        If Not includingAgendaItems AndAlso (mrud.AgendaItemId > 0 OrElse mrud.DocumentType = DocumentType.AgendaItem) Then Return False
+                        If Not includingAgendaItems AndAlso (mrud.AgendaItemId > 0 OrElse mrud.DocumentType = GartaNia.Fundamentals.Enums.DocumentType.AgendaItem) Then Return False
                         documentId = mrud.RecordId
                         useAsSource = mrud.UseAsSource
                         Return True

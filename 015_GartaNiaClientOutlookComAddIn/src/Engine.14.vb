@@ -17,8 +17,6 @@ Imports Microsoft.Office.Core
 
 Partial Public Class Engine
 
-    Private Const OUTLOOK_SUCCESSFUL_STARTED_EVENTID As Integer = &H3A98
-    Private Const OUTLOOK_TRYING_TO_CONNECT_TO_URL_EVENTID As Integer = &H3A99
 
 
     Private WithEvents SugegstedContactsSaveBackgroundWorker As System.ComponentModel.BackgroundWorker
@@ -62,7 +60,7 @@ Partial Public Class Engine
                         End If
                     Catch ex As System.Exception
                         MsgBox_OldStyle(GetLabel("@GartaNia_NoObjectsOfSupportedTypes"), MsgBoxStyle.Information, "GartaNia")
-                        LogException.LogFromOutlook(Provider, ex.ToString, True)
+                        GartaNia.Fundamentals.Model.Log.LogException.LogFromOutlook(Provider, ex.ToString, True)
 
                         Exit Sub
                     End Try
@@ -141,7 +139,7 @@ Partial Public Class Engine
                                 MsgBox_OldStyle(ex.Message, MsgBoxStyle.Critical, Nothing)
                             End If
 
-                            LogException.LogFromOutlook(Provider, ex.ToString, True)
+                            GartaNia.Fundamentals.Model.Log.LogException.LogFromOutlook(Provider, ex.ToString, True)
                         End If
                     Finally
                         'Dispose the objects in order to clear unmanaged resources
@@ -151,7 +149,7 @@ Partial Public Class Engine
                     End Try
                 End If
             Catch ex As System.Exception
-                LogException.LogFromOutlook(Provider, ex.ToString, True)
+                GartaNia.Fundamentals.Model.Log.LogException.LogFromOutlook(Provider, ex.ToString, True)
             Finally
                 If selection IsNot Nothing Then
                     Marshal.ReleaseComObject(selection)
@@ -372,7 +370,7 @@ Partial Public Class Engine
             End If
         Catch ex As System.Exception
             Track("SaveSuggestedContact. Error: " & ex.ToString())
-            LogException.LogFromOutlook(Provider, ex.ToString, True)
+            GartaNia.Fundamentals.Model.Log.LogException.LogFromOutlook(Provider, ex.ToString, True)
         End Try
 
         Track("SaveSuggestedContact - END")
@@ -397,7 +395,7 @@ Partial Public Class Engine
                     Try
                         OutlookApp.Explorers.Add(OutlookApp.Session.GetDefaultFolder(OlDefaultFolders.olFolderInbox), OlFolderDisplayMode.olFolderDisplayNormal).Activate()
                     Catch ex As System.Exception
-                        LogException.LogFromOutlook(Provider, ex.ToString, True)
+                        GartaNia.Fundamentals.Model.Log.LogException.LogFromOutlook(Provider, ex.ToString, True)
                     End Try
                 End If
 
@@ -453,7 +451,7 @@ Partial Public Class Engine
 
                                     gartaniaItem.Send()
                                 Catch ex As System.Exception
-                                    LogException.LogFromOutlook(Provider, ex.ToString, False)
+                                    GartaNia.Fundamentals.Model.Log.LogException.LogFromOutlook(Provider, ex.ToString, False)
 
                                     ' The text matched here is the access-violation message.
                                     ' It is shown as a refusal by Outlook, not as a GartaNia
@@ -485,7 +483,7 @@ Partial Public Class Engine
                             MsgBox_OldStyle(ex.Message, MsgBoxStyle.Critical, "GartaNia")
                         End If
 
-                        LogException.LogFromOutlook(Provider, ex.ToString, True)
+                        GartaNia.Fundamentals.Model.Log.LogException.LogFromOutlook(Provider, ex.ToString, True)
 
                     Finally
                         If gartaniaItem IsNot Nothing Then

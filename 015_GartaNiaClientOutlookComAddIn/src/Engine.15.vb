@@ -130,7 +130,7 @@ Partial Public Class Engine
                 If onlineLogs.ContainsKey(NodeType.LinkedPictureFactory) Then
                     picDate = onlineLogs(NodeType.LinkedPictureFactory).LastModified
                 End If
-                LinkedPicture.UpdateCache(MyApplication.Provider, picDate)
+                GartaNia.Fundamentals.Model.LinkedPicture.UpdateCache(MyApplication.Provider, picDate)
             End If
         End If
     End Sub

@@ -402,10 +402,6 @@ Partial Public Class Engine
 #End Region
 
 
-    Private Function DebugGetString() As String
-        Return ClientDebug.GetNormalizedDebugValue
-    End Function
-
     ''' <summary>
     ''' Does nothing for an empty message or when there is no provider. The debug value is appended
     ''' unless the message already carries the mark, so a message is not extended twice. Failures

@@ -68,13 +68,13 @@ Partial Public Class Engine
     ''' </summary>
     ''' <value></value>
     ''' <returns></returns>
-    Public Property OpenedDocuments() As Dictionary(Of String, Document)
+    Public Property OpenedDocuments() As Dictionary(Of String, GartaNia.Fundamentals.Model.Document)
         Get
             ' Created lazily, so this getter never returns Nothing unless Nothing was assigned.
-            If _OpenedDocuments Is Nothing Then _OpenedDocuments = New Dictionary(Of String, Document)
+            If _OpenedDocuments Is Nothing Then _OpenedDocuments = New Dictionary(Of String, GartaNia.Fundamentals.Model.Document)
             Return _OpenedDocuments
         End Get
-        Set(ByVal value As Dictionary(Of String, Document))
+        Set(ByVal value As Dictionary(Of String, GartaNia.Fundamentals.Model.Document))
             _OpenedDocuments = value
         End Set
     End Property

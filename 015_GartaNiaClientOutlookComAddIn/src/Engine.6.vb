@@ -79,7 +79,7 @@ Partial Public Class Engine
             Catch selectionEx As Exception
 
               If Provider IsNot Nothing Then
-                LogException.LogFromOutlook(Provider, selectionEx.ToString, True)
+                GartaNia.Fundamentals.Model.Log.LogException.LogFromOutlook(Provider, selectionEx.ToString, True)
               End If
               Exit Sub
 
@@ -167,7 +167,7 @@ Partial Public Class Engine
                 MyApplication.MsgBox_OldStyle(showEx.Message, MsgBoxStyle.Critical, "GartaNia")
               End If
 
-              LogException.LogFromOutlook(Provider, showEx.ToString, True)
+              GartaNia.Fundamentals.Model.Log.LogException.LogFromOutlook(Provider, showEx.ToString, True)
 
             End Try
 
@@ -180,7 +180,7 @@ Partial Public Class Engine
               MyApplication.MsgBox_OldStyle(ex.Message, MsgBoxStyle.Critical, "GartaNia")
             End If
 
-            LogException.LogFromOutlook(Provider, ex.ToString, True)
+            GartaNia.Fundamentals.Model.Log.LogException.LogFromOutlook(Provider, ex.ToString, True)
 
           End Try
 
@@ -203,7 +203,7 @@ Partial Public Class Engine
         ' Logging may itself fail, and such a failure is swallowed so nothing escapes the button
         ' handler.
         Try
-          LogException.LogFromOutlook(Provider, ex.ToString, True)
+          GartaNia.Fundamentals.Model.Log.LogException.LogFromOutlook(Provider, ex.ToString, True)
         Catch logEx As Exception
         End Try
 

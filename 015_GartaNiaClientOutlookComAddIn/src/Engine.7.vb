@@ -30,13 +30,6 @@ Partial Public Class Engine
 
 #Region "Public Variables"
 
-    ''' <summary>
-    ''' Keyed by document Id, holding the version that was opened in read mode. The version
-    ''' check reads it, and the entry is removed only after a successful switch.
-    ''' </summary>
-    Public Property GartaniaReadModeDocuments As Generic.Dictionary(Of Integer, DocumentVersionByPath)
-
-    Public Shared Property Provider As Fundamentals.Model.Providers.WebService.Provider
 
 #End Region
 
@@ -57,7 +50,7 @@ Partial Public Class Engine
         Dim MSProjectInstance As MSProject.Application
         Dim LocalFullPath As String = ""
         Dim FileName As String = ""
-        Dim GartaniaDocument As Document
+        Dim GartaniaDocument As GartaNia.Fundamentals.Model.Document
 
         Select Case hostType
             Case AddinExpress.MSO.ADXOfficeHostApp.ohaExcel
@@ -192,13 +185,13 @@ Partial Public Class Engine
                 If GartaniaDocument.AgendaItem(True).CommitteeId > 0 Then
                     needCheckDocumentPermission = False
                     'Use the more error tolerant if rule for the new Agenda permission
-                    Dim funcRule As [Function] = GartaniaDocument.Agenda_FunctionToCheckUserCanEditItem
-                    If funcRule = [Function].AllowEverybody Then
+                    Dim funcRule As GartaNia.Fundamentals.Enums.Function = GartaniaDocument.Agenda_FunctionToCheckUserCanEditItem
+                    If funcRule = GartaNia.Fundamentals.Enums.Function.AllowEverybody Then
                         allowSwitchToEditMode = True
-                    ElseIf funcRule = [Function].NotDefined Then
+                    ElseIf funcRule = GartaNia.Fundamentals.Enums.Function.NotDefined Then
                         allowSwitchToEditMode = False
                         needCheckDocumentPermission = False
-                    ElseIf funcRule <> [Function].NotDefined Then
+                    ElseIf funcRule <> GartaNia.Fundamentals.Enums.Function.NotDefined Then
                         allowSwitchToEditMode = AgendaPemissionCache.CheckAgendaPermission(Provider, Provider.UserId, GartaniaDocument.AgendaItem(True).CommitteeId, funcRule)
                     End If
                 Else
@@ -213,7 +206,7 @@ Partial Public Class Engine
         ' The document permission is consulted only when the agenda branch didn't already
         ' decide.
         If needCheckDocumentPermission Then
-            allowSwitchToEditMode = CommonFunctions.DocumentPermission(GartaniaDocument.Id).HasPermission([Function].Documents_EditContentForDocumentWithLatestVersion)
+            allowSwitchToEditMode = CommonFunctions.DocumentPermission(GartaniaDocument.Id).HasPermission(GartaNia.Fundamentals.Enums.Function.Documents_EditContentForDocumentWithLatestVersion)
         End If
 
         If allowSwitchToEditMode = False Then
@@ -245,10 +238,10 @@ Partial Public Class Engine
             Exit Sub
         End If
 
-        Dim checkOutFolder As String = GartaniaDocument.HomeDirectoryPath(Document.PathType.CheckOutPath, Nothing)
+        Dim checkOutFolder As String = GartaniaDocument.HomeDirectoryPath(GartaNia.Fundamentals.Model.Document.PathType.CheckOutPath, Nothing)
         ' The name is built for the latest version, which after the check above is the version
         ' that is open.
-        Dim checkoutFileName As String = GartaniaDocument.FileName(Document.PathType.CheckOutPath, GartaniaDocument.LatestVersion.Version, MyApplication.License, "", "", False, False, 50)
+        Dim checkoutFileName As String = GartaniaDocument.FileName(GartaNia.Fundamentals.Model.Document.PathType.CheckOutPath, GartaniaDocument.LatestVersion.Version, MyApplication.License, "", "", False, False, 50)
         GartaniaDocument.CheckOutPath = IO.Path.Combine(checkOutFolder, checkoutFileName)
         ' Path and user are set only in memory here. They are persisted at SaveCheckOutInfo,
         ' once the OneDrive decision is final.

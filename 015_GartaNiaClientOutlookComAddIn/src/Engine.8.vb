@@ -101,7 +101,7 @@ Partial Public Class Engine
             ' The finish mode and the checkin prefix are recorded before anything is saved or
             ' closed.
             _AddinModule.FinishEditingMode = DocumentFinishEditingMode.UndoCheckOut
-            Dim loadedDocument = Document.LoadById(Provider, documentId, False, False, False, False, False, False, False)
+            Dim loadedDocument = GartaNia.Fundamentals.Model.Document.LoadById(Provider, documentId, False, False, False, False, False, False, False)
             UpdateDocumentCheckinModePrefix(loadedDocument.Id, loadedDocument.FileId, DocumentFinishEditingMode.UndoCheckOut)
 
             Dim hostType = CType(_AddinModule.HostApplicationType, ADXOfficeHostApp)
@@ -142,12 +142,12 @@ Partial Public Class Engine
     ''' <summary>
     ''' Returns Nothing when the document was not opened from GartaNia or has no id.
     ''' </summary>
-    Public Function GetDocumentOpenedFromGartania(hostType As ADXOfficeHostApp) As Document
+    Public Function GetDocumentOpenedFromGartania(hostType As ADXOfficeHostApp) As GartaNia.Fundamentals.Model.Document
         Dim documentId As Integer = 0
         Dim isCheckedOut As Boolean = False
         If IsDocumentOpenedFromGartania(hostType, documentId, isCheckedOut, True) Then
             If documentId <> 0 Then
-                Dim loadedDocument = Document.LoadById(Provider, documentId, False, False, False, False, False, False, False)
+                Dim loadedDocument = GartaNia.Fundamentals.Model.Document.LoadById(Provider, documentId, False, False, False, False, False, False, False)
                 Return loadedDocument
             End If
         End If
@@ -347,7 +347,7 @@ Partial Public Class Engine
     ''' Records the finish mode and the checkin prefix, then saves and closes the document. The
     ''' resulting path is dropped.
     ''' </summary>
-    Public Sub DocumentSilentCheckInForPdfCloseDocument(document As Document, finishEditingMode As DocumentFinishEditingMode)
+    Public Sub DocumentSilentCheckInForPdfCloseDocument(document As GartaNia.Fundamentals.Model.Document, finishEditingMode As DocumentFinishEditingMode)
         _AddinModule.FinishEditingMode = finishEditingMode
         UpdateDocumentCheckinModePrefix(document.Id, document.FileId, finishEditingMode)
         Dim pathToSavedDocument = String.Empty
@@ -358,7 +358,7 @@ Partial Public Class Engine
     ''' Creates a new version of the given document without first saving, closing or validating the
     ''' store.
     ''' </summary>
-    Public Sub DocumentSilentCheckInForPdf(document As Document, actionType As Enums.ActionType, finishEditingMode As DocumentFinishEditingMode)
+    Public Sub DocumentSilentCheckInForPdf(document As GartaNia.Fundamentals.Model.Document, actionType As Enums.ActionType, finishEditingMode As DocumentFinishEditingMode)
         Dim extractedText As String
         document.CheckIn("", actionType, False,
                          DocumentVersionLogAction.CreateVersion,
@@ -382,7 +382,7 @@ Partial Public Class Engine
         If GartaNia.Client.Common.MyApplication.ValidateDocumentStore(isNetworkDriveAvailable, hasNetworkDrive, hasWrongMappedDriveRedirection, forceCheckOnline, e) Then
             _AddinModule.FinishEditingMode = finishEditingMode
 
-            Dim loadedDocument = Document.LoadById(Provider, documentId, False, False, False, False, False, False, False)
+            Dim loadedDocument = GartaNia.Fundamentals.Model.Document.LoadById(Provider, documentId, False, False, False, False, False, False, False)
             UpdateDocumentCheckinModePrefix(loadedDocument.Id, loadedDocument.FileId, finishEditingMode)
 
             ' Only the ContinueCheckOut path overwrites this. For every other mode it stays true,
@@ -436,7 +436,7 @@ Partial Public Class Engine
                     If forceUseOneDrive Then
                         debug_info = debug_info & vbCrLf & "CheckOutPathConvResult:" & vbCrLf & CheckOutPathConverter.CheckOutPathConversionResult.Debug_Info(convResult)
                     End If
-                    LogException.LogFromOutlook(Provider, debug_info, False)
+                    GartaNia.Fundamentals.Model.Log.LogException.LogFromOutlook(Provider, debug_info, False)
                 End If
             End If
         End If

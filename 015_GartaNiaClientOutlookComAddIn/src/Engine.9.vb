@@ -37,7 +37,7 @@ Partial Public Class Engine
     ''' Create path for document
     ''' </summary>
     Private Sub ContinueDocumentEditingWithCorrectPath(ByVal documentId As Integer, ByVal previousVersionCheckedOutPath As String, checkOutPathConvResult As CheckOutPathConverter.CheckOutPathConversionResult)
-        Dim currentDoc As Document = Document.LoadById(Provider(), documentId, False, False, False, False, False, False, False)
+        Dim currentDoc As GartaNia.Fundamentals.Model.Document = GartaNia.Fundamentals.Model.Document.LoadById(Provider(), documentId, False, False, False, False, False, False, False)
         Dim currentDocumentDirectoryPath As String = currentDoc.HomeDirectoryPath()
         ' The name is built from the latest version, so the saved copy carries the current version
         ' number.
@@ -56,7 +56,7 @@ Partial Public Class Engine
         currentDoc.SaveCheckOutInfo()
 
         ' The target folder must exist before the host application saves into it.
-        File.CheckExistsOrCreateFolder(currentDocumentDirectoryPath)
+        GartaNia.Functions.File.CheckExistsOrCreateFolder(currentDocumentDirectoryPath)
 
         Dim hostApplication As ADXOfficeHostApp = _AddinModule.HostApplicationType
         Select Case hostApplication
@@ -102,17 +102,17 @@ Partial Public Class Engine
         ' and does not undo the save.
         Try
             Dim msg As String = String.Empty
-            If Not String.IsNullOrWhiteSpace(previousVersionCheckedOutPath) AndAlso IO.File.Exists(previousVersionCheckedOutPath) Then File.DeleteDocument(previousVersionCheckedOutPath, msg)
+            If Not String.IsNullOrWhiteSpace(previousVersionCheckedOutPath) AndAlso IO.File.Exists(previousVersionCheckedOutPath) Then GartaNia.Functions.File.DeleteDocument(previousVersionCheckedOutPath, msg)
             TryDeleteFile(checkOutPathConvResult.OneDrivePath)
             ' DeleteDocument reports problems through msg rather than throwing, so a non-empty msg
             ' means the delete failed.
             If Not String.IsNullOrEmpty(msg) Then
-                LogException.LogFromOutlook(Provider, msg)
+                GartaNia.Fundamentals.Model.Log.LogException.LogFromOutlook(Provider, msg)
                 Track("Removing previous version on check in and continue: " & msg)
             End If
 
         Catch ex As Exception
-            LogException.LogFromOutlook(Provider, ex.ToString)
+            GartaNia.Fundamentals.Model.Log.LogException.LogFromOutlook(Provider, ex.ToString)
             Track("Removing previous version on check in and continue: " & ex.ToString)
         End Try
         ' The recently used cache is flagged stale and the ribbon is redrawn, so it shows the new
@@ -136,7 +136,7 @@ Partial Public Class Engine
             If Debug_IsPathOrNameContainsDocNumber(path, False) Then showTrace = True
             Dim sw As Stopwatch = Stopwatch.StartNew()
             ' Up to 5 attempts, 300 ms apart.
-            resultOfDeleting = File.TryDeleteWithRetry(path, 5, 300, latestError, countOfAttempts)
+            resultOfDeleting = GartaNia.Functions.File.TryDeleteWithRetry(path, 5, 300, latestError, countOfAttempts)
             sw.Stop()
             If resultOfDeleting Then
                 ' A reported success is checked again after 300 ms, and the result only counts if
@@ -157,7 +157,7 @@ Partial Public Class Engine
                 Try
                     If showTrace OrElse Not resultOfDeleting Then
                         Dim correlationID As String = "13815401"
-                        LogException.MultipleLog(
+                        GartaNia.Fundamentals.Model.Log.LogException.MultipleLog(
                                 MyApplication.Provider, correlationID, track1, GartaNia.Fundamentals.Model.Log.ExceptionType.OtherHandledException)
                     End If
                 Catch ex As Exception
@@ -165,7 +165,7 @@ Partial Public Class Engine
                 End Try
             End If
         Catch ex As Exception
-            LogException.LogFromWordAddIn(Provider, ex.ToString)
+            GartaNia.Fundamentals.Model.Log.LogException.LogFromWordAddIn(Provider, ex.ToString)
             Track("TryDeleteFile: " & vbNewLine & path & vbNewLine & ex.ToString)
         End Try
     End Sub
@@ -426,7 +426,7 @@ Partial Public Class Engine
                     ' A failed save is logged, and the path is still returned.
                     excelApp.ActiveWorkbook().Save()
                 Catch ex As Exception
-                    LogException.LogFromOutlook(Provider, ex.ToString)
+                    GartaNia.Fundamentals.Model.Log.LogException.LogFromOutlook(Provider, ex.ToString)
                 End Try
             End If
             'must return real path in order to check whether we can converted to pdf as this should be real file.

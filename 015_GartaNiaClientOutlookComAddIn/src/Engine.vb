@@ -65,13 +65,25 @@ Partial Public Class Engine
     ''' Value: Document
     ''' This is the document collection for the MailItem Perform events to find the opened Word document.
     ''' </summary>
-    Private _OpenedDocuments As Dictionary(Of String, Document)
+    Private _OpenedDocuments As Dictionary(Of String, GartaNia.Fundamentals.Model.Document)
     Private _GartaniaReadModeDocuments As Dictionary(Of Integer, DocumentVersionByPath)
 
 #End Region
 
 #Region "License Property"
-    Private Shared _License As License.License
+    Private Shared _License As GartaNia.Fundamentals.Model.License.License
+
+    ''' <summary>
+    ''' The licence of the GartaNia installation, as the client application holds it; read once.
+    ''' </summary>
+    Public Shared ReadOnly Property License As GartaNia.Fundamentals.Model.License.License
+        Get
+            If _License Is Nothing Then
+                _License = Common.MyApplication.License
+            End If
+            Return _License
+        End Get
+    End Property
 
 #End Region
 
@@ -322,18 +334,18 @@ Partial Public Class Engine
                     Else
                         attachDialog.AttachmentType = AttachmentType.Document
                         Dim documentIds As String = node.Id.ToString()
-                        Dim documents As GartaNiaObjectList(Of Document) = New GartaNiaObjectList(Of Document)()
-                        documents = Document.LoadListFromIdList(MyApplication.Provider, documentIds, True)
+                        Dim documents As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Document) = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Document)()
+                        documents = GartaNia.Fundamentals.Model.Document.LoadListFromIdList(MyApplication.Provider, documentIds, True)
                         Dim linkedTitles As String = String.Empty
                         Dim failedTitles As String = String.Empty
                         If documents IsNot Nothing AndAlso documents.Count > 0 Then
-                            For Each doc As Document In documents
+                            For Each doc As GartaNia.Fundamentals.Model.Document In documents
                                 ' Linked documents are only collected here for the combined
                                 ' message after the loop.
                                 If doc.IsLinkedDocument Then
                                     linkedTitles = linkedTitles & doc.Title & ", "
                                 End If
-                                Dim showType As DocumentVersion.ShowDocumentTypeVersion
+                                Dim showType As GartaNia.Fundamentals.Model.DocumentVersion.ShowDocumentTypeVersion
                                 ' The latest version is sent only when it carries a minor version
                                 ' above zero and the user may edit the document or see minor
                                 ' versions. Otherwise the active version is sent. For example,
@@ -341,21 +353,21 @@ Partial Public Class Engine
                                 ' gets the active version. With a latest version of 3.0, everyone
                                 ' gets the active version.
                                 If doc.LatestVersion.MinorVersion > 0 Then
-                                    If Not CommonFunctions.DocumentPermission(doc.Id).HasPermission([Function].DocumentEdit) AndAlso Not CommonFunctions.DocumentPermission(doc.Id).HasPermission([Function].DocumentShowMinorVersions) Then
-                                        showType = DocumentVersion.ShowDocumentTypeVersion.ActiveVersion
+                                    If Not CommonFunctions.DocumentPermission(doc.Id).HasPermission(GartaNia.Fundamentals.Enums.Function.DocumentEdit) AndAlso Not CommonFunctions.DocumentPermission(doc.Id).HasPermission(GartaNia.Fundamentals.Enums.Function.DocumentShowMinorVersions) Then
+                                        showType = GartaNia.Fundamentals.Model.DocumentVersion.ShowDocumentTypeVersion.ActiveVersion
                                     Else
-                                        showType = DocumentVersion.ShowDocumentTypeVersion.LatestVersion
+                                        showType = GartaNia.Fundamentals.Model.DocumentVersion.ShowDocumentTypeVersion.LatestVersion
                                     End If
                                 Else
-                                    showType = DocumentVersion.ShowDocumentTypeVersion.ActiveVersion
+                                    showType = GartaNia.Fundamentals.Model.DocumentVersion.ShowDocumentTypeVersion.ActiveVersion
                                 End If
-                                If showType = DocumentVersion.ShowDocumentTypeVersion.ActiveVersion Then
+                                If showType = GartaNia.Fundamentals.Model.DocumentVersion.ShowDocumentTypeVersion.ActiveVersion Then
                                     Try
                                         Dim reason As CommonDocumentAction.CantShowDocumentReason = CommonDocumentAction.CantShowDocumentReason.None
                                         ' On refusal the progress indicator is hidden so the
                                         ' message box is not covered, then shown again before
                                         ' moving on to the next document.
-                                        If Not CommonDocumentAction.ShowActiveVersion(doc, MyApplication.Provider, True, False, App.RunningProcess.GetProgress(), False, reason, False, False, True, Document.PathType.Attachment) Then
+                                        If Not CommonDocumentAction.ShowActiveVersion(doc, MyApplication.Provider, True, False, App.RunningProcess.GetProgress(), False, reason, False, False, True, GartaNia.Fundamentals.Model.Document.PathType.Attachment) Then
                                             App.RunningProcess.HideProgress()
                                             MyApplication.MsgBox_Old(Label.GetLabel("@General_DocNoActiveVersNumber", New String() {doc.Title}), MsgBoxStyle.Exclamation, Label.GetLabel("@General_ConflictWithDoc"))
                                             App.RunningProcess.ShowProgress(Label.GetLabel("@General_LoadingDocuments"), False, Nothing)
@@ -384,11 +396,11 @@ Partial Public Class Engine
                                         mail.Attachments.Add(GetSendPath(doc, showType), Reflection.Missing.Value, Reflection.Missing.Value, doc.Title & doc.Extension)
                                         ' Sending is logged only after Outlook has accepted the
                                         ' attachment, so a failed Add leaves no log entry.
-                                        Log.LogEntry.Log(MyApplication.Provider, doc.Id, TableId.Documents, MyApplication.Provider.UserId, Log.LogEntry.ActionType.SendAsAttachment, "", Log.LogEntry.GetActiveVersionAsEntryData(doc), 0)
+                                        Log.LogEntry.Log(MyApplication.Provider, doc.Id, GartaNia.Fundamentals.Enums.TableId.Documents, MyApplication.Provider.UserId, Log.LogEntry.ActionType.SendAsAttachment, "", Log.LogEntry.GetActiveVersionAsEntryData(doc), 0)
                                     End If
                                     If TypeOf genericItem Is Outlook.AppointmentItem Then
                                         appointment.Attachments.Add(GetSendPath(doc, showType), Reflection.Missing.Value, Reflection.Missing.Value, doc.Title & doc.Extension)
-                                        Log.LogEntry.Log(MyApplication.Provider, doc.Id, TableId.Documents, MyApplication.Provider.UserId, Log.LogEntry.ActionType.SendAsAttachment, "", Log.LogEntry.GetActiveVersionAsEntryData(doc), 0)
+                                        Log.LogEntry.Log(MyApplication.Provider, doc.Id, GartaNia.Fundamentals.Enums.TableId.Documents, MyApplication.Provider.UserId, Log.LogEntry.ActionType.SendAsAttachment, "", Log.LogEntry.GetActiveVersionAsEntryData(doc), 0)
                                     End If
                                 End If
                             Next
@@ -423,9 +435,9 @@ Partial Public Class Engine
     Private Sub PerformForDocumentsAsPdf(ByVal attachDialog As EmailAttachDocument, ByVal genericItem As Object)
         Dim mail As Outlook.MailItem = Nothing
         Dim appointment As Outlook.AppointmentItem = Nothing
-        Dim documents As GartaNiaDictionary(Of Document, String())
-        Dim showTypes As GartaNiaDictionary(Of Integer, DocumentVersion.ShowDocumentTypeVersion)
-        Dim showType As DocumentVersion.ShowDocumentTypeVersion
+        Dim documents As GartaNiaDictionary(Of GartaNia.Fundamentals.Model.Document, String())
+        Dim showTypes As GartaNiaDictionary(Of Integer, GartaNia.Fundamentals.Model.DocumentVersion.ShowDocumentTypeVersion)
+        Dim showType As GartaNia.Fundamentals.Model.DocumentVersion.ShowDocumentTypeVersion
         If attachDialog.SelectedNodes IsNot Nothing AndAlso attachDialog.SelectedNodes.Count() <> 0 Then
             Try
                 If TypeOf genericItem Is Outlook.MailItem Then
@@ -448,25 +460,25 @@ Partial Public Class Engine
                 documents = GetMultiplyDocumentsToShowAsPdf(attachDialog)
                 ' Progress is hidden before the conversion, which manages its own display.
                 App.RunningProcess.HideProgress()
-                showTypes = New GartaNiaDictionary(Of Integer, DocumentVersion.ShowDocumentTypeVersion)()
-                For Each doc As Document In documents.Keys
+                showTypes = New GartaNiaDictionary(Of Integer, GartaNia.Fundamentals.Model.DocumentVersion.ShowDocumentTypeVersion)()
+                For Each doc As GartaNia.Fundamentals.Model.Document In documents.Keys
                     ' Same version rule as for plain attachments, so a PDF never exposes a version
                     ' the user could not receive as a file.
                     If doc.LatestVersion.MinorVersion > 0 Then
-                        If Not CommonFunctions.DocumentPermission(doc.Id).HasPermission([Function].DocumentEdit) AndAlso Not CommonFunctions.DocumentPermission(doc.Id).HasPermission([Function].DocumentShowMinorVersions) Then
-                            showType = DocumentVersion.ShowDocumentTypeVersion.ActiveVersion
+                        If Not CommonFunctions.DocumentPermission(doc.Id).HasPermission(GartaNia.Fundamentals.Enums.Function.DocumentEdit) AndAlso Not CommonFunctions.DocumentPermission(doc.Id).HasPermission(GartaNia.Fundamentals.Enums.Function.DocumentShowMinorVersions) Then
+                            showType = GartaNia.Fundamentals.Model.DocumentVersion.ShowDocumentTypeVersion.ActiveVersion
                         Else
-                            showType = DocumentVersion.ShowDocumentTypeVersion.LatestVersion
+                            showType = GartaNia.Fundamentals.Model.DocumentVersion.ShowDocumentTypeVersion.LatestVersion
                         End If
                     Else
-                        showType = DocumentVersion.ShowDocumentTypeVersion.ActiveVersion
+                        showType = GartaNia.Fundamentals.Model.DocumentVersion.ShowDocumentTypeVersion.ActiveVersion
                     End If
                     ' The chosen version is stored by document id because both the conversion and
                     ' GetSendPath later look it up there.
                     showTypes.Add(doc.Id, showType)
                 Next
                 DocumentAction.ShowDocumentsAsPdf(documents, False, showTypes)
-                For Each doc As Document In documents.Keys
+                For Each doc As GartaNia.Fundamentals.Model.Document In documents.Keys
                     ' Only documents whose checkout path now ends in "pdf", compared
                     ' case-insensitively, are attached. A document whose conversion left no PDF is
                     ' skipped without a message.
@@ -474,11 +486,11 @@ Partial Public Class Engine
                         If TypeOf genericItem Is Outlook.MailItem Then
                             mail.Attachments.Add(GetSendPath(doc, showTypes(doc.Id)), Reflection.Missing.Value, Reflection.Missing.Value, doc.Title & ".pdf")
                             ' Logged as a PDF send, separately from plain attachments.
-                            Log.LogEntry.Log(MyApplication.Provider, doc.Id, TableId.Documents, MyApplication.Provider.UserId, Log.LogEntry.ActionType.SendAsPdfAttachment, "", Log.LogEntry.GetActiveVersionAsEntryData(doc), 0)
+                            Log.LogEntry.Log(MyApplication.Provider, doc.Id, GartaNia.Fundamentals.Enums.TableId.Documents, MyApplication.Provider.UserId, Log.LogEntry.ActionType.SendAsPdfAttachment, "", Log.LogEntry.GetActiveVersionAsEntryData(doc), 0)
                         End If
                         If TypeOf genericItem Is Outlook.AppointmentItem Then
                             appointment.Attachments.Add(GetSendPath(doc, showTypes(doc.Id)), Reflection.Missing.Value, Reflection.Missing.Value, doc.Title & ".pdf")
-                            Log.LogEntry.Log(MyApplication.Provider, doc.Id, TableId.Documents, MyApplication.Provider.UserId, Log.LogEntry.ActionType.SendAsPdfAttachment, "", Log.LogEntry.GetActiveVersionAsEntryData(doc), 0)
+                            Log.LogEntry.Log(MyApplication.Provider, doc.Id, GartaNia.Fundamentals.Enums.TableId.Documents, MyApplication.Provider.UserId, Log.LogEntry.ActionType.SendAsPdfAttachment, "", Log.LogEntry.GetActiveVersionAsEntryData(doc), 0)
                         End If
                     End If
                 Next

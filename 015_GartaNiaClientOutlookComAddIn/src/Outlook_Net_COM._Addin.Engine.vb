@@ -331,6 +331,20 @@ Partial Public Class Engine
         End If
     End Sub
 
+    ''' <summary>
+    ''' The end of a connection check (DoWork hands it its result: True when the check found an
+    ''' error). Unless the add-in is shutting down, the ribbon is refreshed so that its buttons leave
+    ''' the "Connecting..." state for the state the check set.
+    ''' </summary>
+    Private Sub ConnectionCheckBackgroundWorker_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs)
+        Dim resultError As Boolean = e.Error IsNot Nothing OrElse (TypeOf e.Result Is Boolean AndAlso CBool(e.Result))
+        Track("ConnectionCheckBackgroundWorker_RunWorkerCompleted. ResultError = " & resultError.ToString())
+        If Check_AddinModule_InAddinBeginShutdown("ConnectionCheckBackgroundWorker_RunWorkerCompleted") Then
+            Return
+        End If
+        _AddinModule.SendMessage(_AddinModule.REFRESH_RIBBON_MESSAGE)
+    End Sub
+
     Private Sub SetErrorLoadState(ex As Exception)
         If Not ex Is Nothing Then
             Track("Engine - SetErrorLoadState: " & ex.ToString)

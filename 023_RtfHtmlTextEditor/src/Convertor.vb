@@ -372,7 +372,7 @@ Public Class Convertor
                         Case "<s>"
                             currentFont.Strike = True
                         Case "<br>", "<br/>"
-                            sFont = sFont + "\par \r\n"
+                            sFont = sFont + "\par " + vbCrLf
                     End Select
 
                 Loop

@@ -72,13 +72,13 @@ Public Class ArchiveDocument
 
         errorMessage = String.Empty
 
-        Dim fileExists = File.FileExists(documentFileLocation)
+        Dim fileExists = Global.GartaNia.Functions.File.FileExists(documentFileLocation)
         ' Waits for the file to appear. This is one check, then up to 20 more at 300 ms intervals,
         ' so about 6 seconds in the worst case.
         Dim maximumtries = 20
         Dim currentTry = 0
         While Not fileExists AndAlso currentTry < maximumtries
-            fileExists = File.FileExists(documentFileLocation)
+            fileExists = Global.GartaNia.Functions.File.FileExists(documentFileLocation)
             currentTry = currentTry + 1
             If Not fileExists Then
                 Thread.Sleep(300)
@@ -141,7 +141,7 @@ Public Class ArchiveDocument
             Catch ex As SourceFileNoFoundException
                 errorMessage = ex.GetNiceExceptionMessage()
                 Return Nothing
-            Catch ex As ServerException
+            Catch ex As Fundamentals.Exceptions.ServerException
                 ' A missing parent gets a readable label plus the server's message. Any other
                 ' server error reports the full exception text.
                 If ex.ServerException.ExceptionType = "ParentIsMissingException" Then

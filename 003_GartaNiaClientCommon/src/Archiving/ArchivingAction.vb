@@ -52,7 +52,7 @@ Public Class ArchivingAction
     '==================================================================================================================
     '   ARCHIVE Document file to location as a new document
     '==================================================================================================================
-    Public Shared Function Archive(ByVal document As Document, ByVal documentFileLocation As String, ByVal location As NodeBase, ByVal form As Form, ByVal deleteIfSucceed As Boolean, ByVal keepCheckedOut As Boolean, ByVal createDocumentType As CreateDocumentType, ByVal description As String, ByVal progress As App.RunningProcess, Optional ByVal formDisabling As Boolean = True) As String
+    Public Shared Function Archive(ByVal document As Fundamentals.Model.Document, ByVal documentFileLocation As String, ByVal location As NodeBase, ByVal form As Form, ByVal deleteIfSucceed As Boolean, ByVal keepCheckedOut As Boolean, ByVal createDocumentType As CreateDocumentType, ByVal description As String, ByVal progress As App.RunningProcess, Optional ByVal formDisabling As Boolean = True) As String
         If document Is Nothing Then Return ""
 
         ' With formDisabling False the form stays enabled during the import.
@@ -67,7 +67,7 @@ Public Class ArchivingAction
         Application.DoEvents()
         Return errorString
     End Function
-    Private Shared Function ArchiveDocument(ByVal document As Document, ByVal documentFileLocation As String, ByVal location As NodeBase, ByVal documentTypeId As Integer, ByVal deleteIfSucceed As Boolean, ByVal keepCheckedOut As Boolean, ByVal createDocumentType As CreateDocumentType, ByVal description As String) As String
+    Private Shared Function ArchiveDocument(ByVal document As Fundamentals.Model.Document, ByVal documentFileLocation As String, ByVal location As NodeBase, ByVal documentTypeId As Integer, ByVal deleteIfSucceed As Boolean, ByVal keepCheckedOut As Boolean, ByVal createDocumentType As CreateDocumentType, ByVal description As String) As String
         If document Is Nothing Then Return ""
 
         Dim errorString As String
@@ -85,7 +85,7 @@ Public Class ArchivingAction
     '=========================================================================================================================
     '	documentTypeId = document type for new document
     '=========================================================================================================================
-    Private Shared Function ArchiveDocumentIntern(ByVal document As Document, ByVal documentFileLocation As String, ByVal location As NodeBase, ByVal documentTypeId As Integer, ByVal deleteIfSucceed As Boolean, ByVal updateDialogForm As Boolean, ByVal keepCheckedOut As Boolean, ByVal createDocumentType As CreateDocumentType, ByVal description As String) As String
+    Private Shared Function ArchiveDocumentIntern(ByVal document As Fundamentals.Model.Document, ByVal documentFileLocation As String, ByVal location As NodeBase, ByVal documentTypeId As Integer, ByVal deleteIfSucceed As Boolean, ByVal updateDialogForm As Boolean, ByVal keepCheckedOut As Boolean, ByVal createDocumentType As CreateDocumentType, ByVal description As String) As String
         If document Is Nothing Then Return Label.GetLabel("@Outlook_NothingToImport")
 
         Dim errorString As String = String.Empty

@@ -183,10 +183,10 @@ Public Class ArchivingDlg
     End Sub
 
     Private Sub GeneratePdfReport()
-        Dim reportItems As New GartaNiaObjectList(Of ArchivingItemProxy)
+        Dim reportItems As New GartaNiaObjectList(Of EmailArchivingItemProxy)
 
         For Each item As ArchivingItem In Me.ArchivingItems
-            Dim itemProxy As New ArchivingItemProxy()
+            Dim itemProxy As New EmailArchivingItemProxy()
             itemProxy.Status = item.Status
             itemProxy.DocumentEmailImage = item.DocumentEmailImage
             itemProxy.MailDisplayText = item(False)
@@ -195,7 +195,7 @@ Public Class ArchivingDlg
             reportItems.Add(itemProxy)
         Next
 
-        Dim reportGenerator As New ArchivingReport(reportItems)
+        Dim reportGenerator As New EmailArchivingReport(reportItems)
         reportGenerator.Generate(Path.CreateGUIDTempFolder(), Nothing, False)
     End Sub
 

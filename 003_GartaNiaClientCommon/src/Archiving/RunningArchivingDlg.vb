@@ -143,8 +143,8 @@ Public Class RunningArchivingDlg
     ''' The delegate's parameter types decide which UpdateItem overload AddressOf binds to, so they
     ''' must match the list overload exactly.
     ''' </summary>
-    Private Delegate Sub UpdateItemDelegate2(item As Object, documentState As ArchivingDlg.DocumentEmailState, importEmailResult As List(Of GartaNia.Client.ImportResultItem))
-    Private Sub ArchivingDlg_UpdateItem(item As Object, documentState As ArchivingDlg.DocumentEmailState, importEmailResult As List(Of GartaNia.Client.ImportResultItem))
+    Private Delegate Sub UpdateItemDelegate2(item As Object, documentState As ArchivingDlg.DocumentEmailState, importEmailResult As List(Of GartaNia.Client.Common.ImportResultItem))
+    Private Sub ArchivingDlg_UpdateItem(item As Object, documentState As ArchivingDlg.DocumentEmailState, importEmailResult As List(Of GartaNia.Client.Common.ImportResultItem))
         If (Me.ArchivingDlg.InvokeRequired) Then
             Dim d As New UpdateItemDelegate2(AddressOf Me.ArchivingDlg.UpdateItem)
             Me.ArchivingDlg.Invoke(d, New Object() {item, documentState, importEmailResult})
@@ -303,7 +303,7 @@ Public Class RunningArchivingDlg
         End Try
     End Sub
 
-    Public Sub UpdateItem(item As Object, documentEmailState As ArchivingDlg.DocumentEmailState, importEmailResult As List(Of GartaNia.Client.ImportResultItem))
+    Public Sub UpdateItem(item As Object, documentEmailState As ArchivingDlg.DocumentEmailState, importEmailResult As List(Of GartaNia.Client.Common.ImportResultItem))
         Me.CheckWaitConversionDialog()
 
         ActivateForm()

@@ -281,9 +281,9 @@ Namespace My
             Timer = New GartaNia.Fundamentals.Model.Timer()
             Timer.Start()
             GartaNiaInstanceFromSettings = ""
-            If MySettings.Default.GartaNiaServer <> "" Then
+            If My.Settings.GartaNiaServer <> "" Then
                 GartaNiaInstanceFromSettings = TakeInstanceName(My.Settings.GartaNiaServer)
-            ElseIf MySettings.Default.GartaNiaCustomServer <> "" Then
+            ElseIf My.Settings.GartaNiaCustomServer <> "" Then
                 GartaNiaInstanceFromSettings = TakeInstanceName(My.Settings.GartaNiaCustomServer)
             End If
             Fundamentals.Model.Providers.Offline.OfflineStorage.GartaNiaInstanceFromSettings = GartaNiaInstanceFromSettings
@@ -302,7 +302,7 @@ Namespace My
             IsNoSplashMode = ExistsInCommandLineKey(MyApplication.CommandLineKeys.NoSplash, My.Application.CommandLineArgs)
 
             IsLoginMode = ExistsInCommandLineKey(MyApplication.CommandLineKeys.Login, My.Application.CommandLineArgs) OrElse _
-                          String.IsNullOrEmpty(MySettings.Default.GartaNiaServer)
+                          String.IsNullOrEmpty(My.Settings.GartaNiaServer)
             WasLoginKeyUsed = ExistsInCommandLineKey(MyApplication.CommandLineKeys.Login, My.Application.CommandLineArgs)
             IsConversionMode = ExistsInCommandLineKey(MyApplication.CommandLineKeys.Conversion, My.Application.CommandLineArgs)
             IsLogMode = ExistsInCommandLineKey(MyApplication.CommandLineKeys.LogMode, My.Application.CommandLineArgs)

@@ -5,11 +5,9 @@ Imports GartaNia
 Namespace My
     Partial Friend Class MyApplication
 
-        Private WebService As GartaNia.Fundamentals.WebServiceClient.GartaNiaServiceClient
         ''' <summary>
         ''' Shared, so there is one flag for all instances of this class.
         ''' </summary>
-        Private Shared IsBackGroundJobRunning As Boolean
 
 #Region "CompareClientAndDatabaseVersions"
         ''' <summary>

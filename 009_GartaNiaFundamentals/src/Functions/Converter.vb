@@ -20,7 +20,7 @@ Public Class Converter
         With gartaNiaObjectList
             ' Each character of valueDelimiter is a separator on its own. Empty entries are
             ' dropped, so a trailing delimiter adds nothing. A non-numeric item makes
-            ' Convert.ToInt32 throw.
+            ' System.Convert.ToInt32 throw.
             .AddRange((From item In value.Split(valueDelimiter.ToCharArray(), StringSplitOptions.RemoveEmptyEntries) Select System.Convert.ToInt32(item)))
         End With
 

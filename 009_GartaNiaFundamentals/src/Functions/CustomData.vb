@@ -64,7 +64,7 @@ Public Class CustomData
             End If
         Next
 
-        Dim resultObjectList As GartaNiaObjectList(Of Field) = Field.LoadByNameList(provider, allFieldNames, Nothing)
+        Dim resultObjectList As GartaNiaObjectList(Of Field) = Global.GartaNia.Fundamentals.Model.MetaForms.Field.LoadByNameList(provider, allFieldNames, Nothing)
 
         For Each item As String In AllStrings
             If item.IndexOf("]") <> -1 Then

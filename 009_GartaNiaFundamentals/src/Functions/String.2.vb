@@ -63,7 +63,7 @@ Public Class [String](Of T)
                 If Not GetType(T).Equals(GetType(GartaNia.Fundamentals.Model.Log.LogEntry.ActionType)) Then
                     enumValue = DirectCast(System.Convert.ChangeType(stringList(index), GetType(T)), T)
                 Else
-                    ' ActionType is rebuilt from its number because Convert.ChangeType cannot turn
+                    ' ActionType is rebuilt from its number because System.Convert.ChangeType cannot turn
                     ' a string into an enum. Non-numeric text makes CInt throw.
                     enumValue = DirectCast(System.Convert.ChangeType(CType(CInt(stringList(index)), GartaNia.Fundamentals.Model.Log.LogEntry.ActionType), GetType(T)), T)
                 End If

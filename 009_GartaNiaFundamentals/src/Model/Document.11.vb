@@ -158,11 +158,11 @@ Namespace Model
                         End If
                     ElseIf x.FieldType = Fundamentals.Enums.Designer.BaseFieldType.Integer Then
                         ' Element names are the lowercased field aliases.
-                        AddControlValue(sw, CType(x, Fundamentals.Model.Designer.Integer).BaseFieldAlias.ToLower(), Convert.ToString(CType(x, Fundamentals.Model.Designer.Integer).DefaultValue), extraCustomData)
+                        AddControlValue(sw, CType(x, Fundamentals.Model.Designer.Integer).BaseFieldAlias.ToLower(), System.Convert.ToString(CType(x, Fundamentals.Model.Designer.Integer).DefaultValue), extraCustomData)
                     ElseIf x.FieldType = Fundamentals.Enums.Designer.BaseFieldType.MultiLineText Then
-                        AddControlValue(sw, CType(x, Fundamentals.Model.Designer.MultiLineText).BaseFieldAlias.ToLower(), Convert.ToString(CType(x, Fundamentals.Model.Designer.MultiLineText).DefaultValue), extraCustomData)
+                        AddControlValue(sw, CType(x, Fundamentals.Model.Designer.MultiLineText).BaseFieldAlias.ToLower(), System.Convert.ToString(CType(x, Fundamentals.Model.Designer.MultiLineText).DefaultValue), extraCustomData)
                     ElseIf x.FieldType = Fundamentals.Enums.Designer.BaseFieldType.Textbox Then
-                        AddControlValue(sw, CType(x, Fundamentals.Model.Designer.Textbox).BaseFieldAlias.ToLower(), Convert.ToString(CType(x, Fundamentals.Model.Designer.Textbox).DefaultValue), extraCustomData)
+                        AddControlValue(sw, CType(x, Fundamentals.Model.Designer.Textbox).BaseFieldAlias.ToLower(), System.Convert.ToString(CType(x, Fundamentals.Model.Designer.Textbox).DefaultValue), extraCustomData)
                     ElseIf x.FieldType = Fundamentals.Enums.Designer.BaseFieldType.Checkbox Then
                         ' A default of 1 is stored as "-1", the Visual Basic value of True, and 0
                         ' is stored as "0". Any other default writes no element.
@@ -172,7 +172,7 @@ Namespace Model
                             AddControlValue(sw, CType(x, Fundamentals.Model.Designer.CheckBox).BaseFieldAlias.ToLower(), "0", extraCustomData)
                         End If
                     ElseIf x.FieldType = Fundamentals.Enums.Designer.BaseFieldType.RadiobuttonList Then
-                        AddControlValue(sw, CType(x, Fundamentals.Model.Designer.RadioButtonList).BaseFieldAlias.ToLower(), Convert.ToString(CType(x, Fundamentals.Model.Designer.RadioButtonList).DefaultValue), extraCustomData)
+                        AddControlValue(sw, CType(x, Fundamentals.Model.Designer.RadioButtonList).BaseFieldAlias.ToLower(), System.Convert.ToString(CType(x, Fundamentals.Model.Designer.RadioButtonList).DefaultValue), extraCustomData)
                     ElseIf x.FieldType = Fundamentals.Enums.Designer.BaseFieldType.ItemSelector Then
                         Dim tempS As String = String.Empty
                         ' Selected ids are joined by single spaces, e.g. {3, 7} gives "3 7". An
@@ -197,10 +197,10 @@ Namespace Model
                             Dim actualDateToSave As Date = Fundamentals.Model.Designer.DateTimePicker.GetDateTime(selectedDatePeriod, CType(x, Fundamentals.Model.Designer.DateTimePicker).DefaultValue, Date.FromOADate(3))
 
                             If actualDateToSave <> Date.FromOADate(3) Then
-                                ' The date is stored as an OLE Automation number. Convert.ToString
+                                ' The date is stored as an OLE Automation number. System.Convert.ToString
                                 ' uses the current culture, so the decimal separator follows that
                                 ' culture.
-                                AddControlValue(sw, CType(x, Fundamentals.Model.Designer.DateTimePicker).BaseFieldAlias.ToLower(), Convert.ToString(actualDateToSave.ToOADate()), extraCustomData)
+                                AddControlValue(sw, CType(x, Fundamentals.Model.Designer.DateTimePicker).BaseFieldAlias.ToLower(), System.Convert.ToString(actualDateToSave.ToOADate()), extraCustomData)
                             End If
                         Catch ex As Exception
                             Dim exceptionMessage As String = String.Empty
@@ -213,7 +213,7 @@ Namespace Model
                         End Try
 
                     ElseIf x.FieldType = Fundamentals.Enums.Designer.BaseFieldType.DropdownList Then
-                        AddControlValue(sw, CType(x, Fundamentals.Model.Designer.ComboBox).BaseFieldAlias.ToLower(), Convert.ToString(CType(x, Fundamentals.Model.Designer.ComboBox).DefaultValue), extraCustomData)
+                        AddControlValue(sw, CType(x, Fundamentals.Model.Designer.ComboBox).BaseFieldAlias.ToLower(), System.Convert.ToString(CType(x, Fundamentals.Model.Designer.ComboBox).DefaultValue), extraCustomData)
                     End If
 
                     ' Picker fields get an empty element only. Their defaults are stored as parts

@@ -46,7 +46,7 @@ Namespace Model
 
             ' A matching extension alone is not enough: the Else branch turns the result back to
             ' False when any of the other three conditions fails.
-            If resultBoolean AndAlso document.FileId = -1 AndAlso document.Type = DocumentType.Letter Then
+            If resultBoolean AndAlso document.FileId = -1 AndAlso document.Type = Global.GartaNia.Fundamentals.Enums.DocumentType.Letter Then
                 Select Case document.ParentType
                     Case NodeType.Case, NodeType.Envelope
                         resultBoolean = True
@@ -72,7 +72,7 @@ Namespace Model
 
             Dim resultBoolean = IsSigningSupportedDocumentExtension(document.Extension)
             If resultBoolean Then
-                If document.Type = DocumentType.Document OrElse document.Type = Enums.DocumentType.Template Then
+                If document.Type = Global.GartaNia.Fundamentals.Enums.DocumentType.Document OrElse document.Type = Enums.DocumentType.Template Then
                     resultBoolean = True
                 Else
                     resultBoolean = False

@@ -541,7 +541,7 @@ Partial Public Class Document
     ''' This uses a throwaway document because SupportMerge depends on Type and ParentType through
     ''' IsLetterMergeSource, not only on the extension.
     ''' </summary>
-    Public Shared Function IsSupportMerge(provider As Provider, type As DocumentType, parentType As GartaNia.Fundamentals.Enums.NodeType, extension As String) As Boolean
+    Public Shared Function IsSupportMerge(provider As Provider, type As Enums.DocumentType, parentType As GartaNia.Fundamentals.Enums.NodeType, extension As String) As Boolean
 
         If provider Is Nothing Then Throw New NullReferenceException("provider")
         Dim newDocument As Document = Document.Create(provider)
@@ -639,7 +639,7 @@ Partial Public Class Document
 #End Region
 
 
-    Public Shared ReadOnly Property IsDocumentRegistration(documentType As DocumentType) As Boolean
+    Public Shared ReadOnly Property IsDocumentRegistration(documentType As Enums.DocumentType) As Boolean
         Get
             Return documentType = Enums.DocumentType.DocumentRegistration
         End Get

@@ -108,10 +108,10 @@ Partial Public Class Document
         Try
             Dim letterMergeSourceDocument As Document = document.LoadLetterMergeSource()
             If letterMergeSourceDocument Is Nothing Then
-                Throw New General.RecordNotFoundException(Label.GetLabel("@General_NoMergeSourceOfDocument"))
+                Throw New GartaNia.Fundamentals.Exceptions.General.RecordNotFoundException(Label.GetLabel("@General_NoMergeSourceOfDocument"))
             End If
             If letterMergeSourceDocument.LatestVersion Is Nothing Then
-                Throw New General.RecordNotFoundException(Label.GetLabel("@General_NoActiveVersionOfMergeSourceDocument"))
+                Throw New GartaNia.Fundamentals.Exceptions.General.RecordNotFoundException(Label.GetLabel("@General_NoActiveVersionOfMergeSourceDocument"))
             End If
 
             Dim checkOutHomeDirectory As String = letterMergeSourceDocument.HomeDirectoryPath(pathType)

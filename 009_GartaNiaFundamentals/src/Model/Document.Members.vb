@@ -67,5 +67,17 @@ Namespace Model
             End Set
         End Property
 
+
+        ''' <summary>
+        ''' Writes the content of the document's version to destinationPath (ByRef: the path
+        ''' actually written comes back), as DocumentContent.GetContent does; progress is shown
+        ''' through showProgress and hideProgress when given.
+        ''' </summary>
+        Private Shared Function GetContent(provider As Provider, documentId As Integer, versionId As Integer, ByRef destinationPath As String,
+                                           Optional showProgress As Action(Of String) = Nothing, Optional hideProgress As Action = Nothing,
+                                           Optional mergeDocument As Boolean = False, Optional keepReadOnly As Boolean = False) As Boolean
+            Return DocumentContent.GetContent(provider, documentId, versionId, destinationPath, showProgress, hideProgress, mergeDocument, keepReadOnly)
+        End Function
+
     End Class
 End Namespace

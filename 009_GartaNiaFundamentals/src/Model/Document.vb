@@ -172,7 +172,7 @@ Namespace Model
 
             ' A null documentIdList throws NullReferenceException here. An empty list gives an
             ' empty id string.
-            For Each id In documentIdList
+            For Each id As Integer In documentIdList
                 idList.Add(id.ToString)
             Next
 

@@ -39,7 +39,7 @@ Namespace Model
 
         Public ReadOnly Property DocumentDirectionString As String
             Get
-                Return EnumValueToString(DocumentDirection)
+                Return GartaNia.Fundamentals.EnumValueToLabel.EnumValueToString(DocumentDirection)
             End Get
         End Property
 
@@ -70,11 +70,11 @@ Namespace Model
 
             ' This list is fixed by hand, unlike the lock and check-in lists, so a new direction
             ' member must be added here to appear. None is included as the first choice.
-            result.Add(New ComboBoxItem(Of Enums.DocumentDirection)(Enums.DocumentDirection.None, EnumValueToString(Enums.DocumentDirection.None)))
-            result.Add(New ComboBoxItem(Of Enums.DocumentDirection)(Enums.DocumentDirection.Internal, EnumValueToString(Enums.DocumentDirection.Internal)))
-            result.Add(New ComboBoxItem(Of Enums.DocumentDirection)(Enums.DocumentDirection.Ingoing, EnumValueToString(Enums.DocumentDirection.Ingoing)))
-            result.Add(New ComboBoxItem(Of Enums.DocumentDirection)(Enums.DocumentDirection.Outgoing, EnumValueToString(Enums.DocumentDirection.Outgoing)))
-            result.Add(New ComboBoxItem(Of Enums.DocumentDirection)(Enums.DocumentDirection.Working_document, EnumValueToString(Enums.DocumentDirection.Working_document)))
+            result.Add(New ComboBoxItem(Of Enums.DocumentDirection)(Enums.DocumentDirection.None, GartaNia.Fundamentals.EnumValueToLabel.EnumValueToString(Enums.DocumentDirection.None)))
+            result.Add(New ComboBoxItem(Of Enums.DocumentDirection)(Enums.DocumentDirection.Internal, GartaNia.Fundamentals.EnumValueToLabel.EnumValueToString(Enums.DocumentDirection.Internal)))
+            result.Add(New ComboBoxItem(Of Enums.DocumentDirection)(Enums.DocumentDirection.Ingoing, GartaNia.Fundamentals.EnumValueToLabel.EnumValueToString(Enums.DocumentDirection.Ingoing)))
+            result.Add(New ComboBoxItem(Of Enums.DocumentDirection)(Enums.DocumentDirection.Outgoing, GartaNia.Fundamentals.EnumValueToLabel.EnumValueToString(Enums.DocumentDirection.Outgoing)))
+            result.Add(New ComboBoxItem(Of Enums.DocumentDirection)(Enums.DocumentDirection.Working_document, GartaNia.Fundamentals.EnumValueToLabel.EnumValueToString(Enums.DocumentDirection.Working_document)))
 
 
             Return result
@@ -85,13 +85,13 @@ Namespace Model
 
             ' Every enum member is listed, in the order GetValues returns. Callers bind to the
             ' anonymous Id and Name properties by name.
-            Return (From ds As Enums.DocumentDirectionLockSuggestion In [Enum].GetValues(GetType(Enums.DocumentDirectionLockSuggestion)).Cast(Of Enums.DocumentDirectionLockSuggestion)() Select New With {.Id = ds, .Name = EnumValueToString(ds)}).ToList
+            Return (From ds As Enums.DocumentDirectionLockSuggestion In [Enum].GetValues(GetType(Enums.DocumentDirectionLockSuggestion)).Cast(Of Enums.DocumentDirectionLockSuggestion)() Select New With {.Id = ds, .Name = GartaNia.Fundamentals.EnumValueToLabel.EnumValueToString(ds)}).ToList
 
         End Function
 
         Public Shared Function GetAllCheckinSuggestions() As System.Collections.IList
 
-            Return (From ds As Enums.DocumentDirectionCheckinSuggestion In [Enum].GetValues(GetType(Enums.DocumentDirectionCheckinSuggestion)).Cast(Of Enums.DocumentDirectionCheckinSuggestion)() Select New With {.Id = ds, .Name = EnumValueToString(ds)}).ToList
+            Return (From ds As Enums.DocumentDirectionCheckinSuggestion In [Enum].GetValues(GetType(Enums.DocumentDirectionCheckinSuggestion)).Cast(Of Enums.DocumentDirectionCheckinSuggestion)() Select New With {.Id = ds, .Name = GartaNia.Fundamentals.EnumValueToLabel.EnumValueToString(ds)}).ToList
 
         End Function
 

@@ -112,7 +112,7 @@ Namespace Model
                 ' DocumentFormatIconId changes.
                 If _DocumentFormatIcon Is Nothing AndAlso DocumentFormatIconId > 0 Then
                     ' TryCast passes Nothing when Provider is not a Database.Provider.
-                    _DocumentFormatIcon = Icon.Icon.LoadById(TryCast(Provider, Database.Provider), DocumentFormatIconId, True)
+                    _DocumentFormatIcon = Icon.Icon.LoadById(TryCast(Provider, GartaNia.Fundamentals.Model.Providers.Database.Provider), DocumentFormatIconId, True)
                     If _DocumentFormatIcon Is Nothing Then
                         _DocumentFormatIcon = Icon.Icon.Create(Provider)
                     End If

@@ -105,7 +105,7 @@ Namespace Model
 
         Public Property OnDocumentImport As OnDocumentImport = OnDocumentImport.UseDocumentTitleField
 
-        Public Property DefaultDocumentDirection As DocumentDirection
+        Public Property DefaultDocumentDirection As Enums.DocumentDirection
 
         Public Property IsDocumentDirectionMandatory As Boolean
 
@@ -467,7 +467,7 @@ Namespace Model
             ' Integer values are cast to the enum without checking they are defined members.
             If currentElement.HasAttribute("onDocumentImport") Then documentType.OnDocumentImport = CType(GetInteger(currentElement, "onDocumentImport"), OnDocumentImport)
 
-            If currentElement.HasAttribute("defaultDocumentDirection") Then documentType.DefaultDocumentDirection = CType(GetInteger(currentElement, "defaultDocumentDirection"), DocumentDirection)
+            If currentElement.HasAttribute("defaultDocumentDirection") Then documentType.DefaultDocumentDirection = CType(GetInteger(currentElement, "defaultDocumentDirection"), Enums.DocumentDirection)
             If currentElement.HasAttribute("isDocumentDirectionMandatory") Then documentType.IsDocumentDirectionMandatory = GetBoolean(currentElement, "isDocumentDirectionMandatory")
 
             If currentElement.HasAttribute("documentTypeUsage") Then documentType.DocumentTypeUsage = CType(GetInteger(currentElement, "documentTypeUsage"), DocumentTypeUsage)

@@ -46,7 +46,7 @@ Namespace Model
         ''' Writes a value for a list field. Only the first field definition with this name is used;
         ''' if none is found, nothing is written. Each option's cpe is compared with FieldValue as
         ''' an integer, so FieldValue must parse as an Int32 whenever the field has options, or
-        ''' Convert.ToInt32 throws. The text stored is FieldValue itself, not the option text.
+        ''' System.Convert.ToInt32 throws. The text stored is FieldValue itself, not the option text.
         ''' </summary>
         Private Sub SetComboboxValue(ByVal provider As Provider, fieldValues As SomeTempClasses.MetaFieldValues, currentObject As ICustomData, newObject As ICustomData)
             Dim selectedText As String

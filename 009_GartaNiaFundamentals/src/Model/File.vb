@@ -3270,7 +3270,7 @@ Namespace Model
                         End Select
                     End If
 
-                    ' Defaults are turned into text by Convert.ToString under the current culture.
+                    ' Defaults are turned into text by System.Convert.ToString under the current culture.
                     ' Decimal values therefore use that culture's separator, for example 2.5
                     ' becomes "2,5" under a comma culture.
                     If ctrl.FieldType = Enums.Designer.BaseFieldType.Currency Then

@@ -808,7 +808,7 @@ Namespace Model
                 Dim sentDate As Date = d
                 Dim startDate As Date = Date.MinValue
                 Dim endDate As Date = Date.MinValue
-                Dim period As Functions.DateTime.EmailGroupDatePeriod = Functions.DateTime.DateToEmailGroupDatePeriod(sentDate, startDate, endDate)
+                Dim period As GartaNia.Fundamentals.Enums.EmailGroupDatePeriod = Functions.DateTime.DateToEmailGroupDatePeriod(sentDate, startDate, endDate)
                 emailGroupName = Functions.DateTime.EmailGroupDatePeriodToString(period, provider)
 
             End If

@@ -416,7 +416,7 @@ Namespace Model
                 If _Icon Is Nothing AndAlso IconId > 0 Then
 
 
-                    Dim lProvider As Database.Provider = TryCast(Me.Provider, Database.Provider)
+                    Dim lProvider As GartaNia.Fundamentals.Model.Providers.Database.Provider = TryCast(Me.Provider, GartaNia.Fundamentals.Model.Providers.Database.Provider)
 
                     _Icon = Model.Icon.Icon.LoadById(lProvider, IconId, True)
                     If _Icon Is Nothing Then

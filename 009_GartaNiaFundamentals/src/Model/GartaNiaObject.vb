@@ -347,7 +347,7 @@ Namespace Model
                                         ' AccountCategory values are integer ids separated by
                                         ' single spaces. An empty text gives no ids. Any other
                                         ' non-integer token, including the empty one between two
-                                        ' spaces, makes Convert.ToInt32 throw.
+                                        ' spaces, makes System.Convert.ToInt32 throw.
                                         Dim splitInc() As String = xmlElementInc.InnerText.Split(" "c)
                                         If splitInc.Length > 0 AndAlso splitInc(0) <> "" Then
                                             For i As Integer = 0 To splitInc.Length - 1

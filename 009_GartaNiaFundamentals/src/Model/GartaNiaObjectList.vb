@@ -187,6 +187,14 @@ Namespace Model
             Return FromXml(providerBase, doc.DocumentElement)
         End Function
 
+        ''' <summary>
+        ''' Reads a list of TItem from xmlString through providerBase (the form some callers use on
+        ''' an empty list instance).
+        ''' </summary>
+        Public Shared Function FromXmlString(Of TItem)(ByVal providerBase As ProviderBase(Of TItem), ByVal xmlString As String) As GartaNiaObjectList(Of TItem)
+            Return GartaNiaObjectList(Of TItem).FromXmlString(providerBase, xmlString)
+        End Function
+
 #End Region
 
 #Region " Sorting "

@@ -65,16 +65,16 @@ Namespace Model
         Public Shared Sub Track(message As String)
             Try
                 Dim trackFilePath As String = Path.Combine(Path.GetDirectoryName([Assembly].GetExecutingAssembly().GetName().CodeBase.Replace("file:///", "").Replace("\", "/")), "general_track.txt")
-                If File.Exists(trackFilePath) Then
+                If System.IO.File.Exists(trackFilePath) Then
                     Dim fileInfo As New FileInfo(trackFilePath)
                     ' The limit is 3 * 1024 * 1024 = 3,145,728 bytes. Past it the whole file is
                     ' overwritten with just this line.
                     If fileInfo IsNot Nothing AndAlso fileInfo.Length > 3 * 1024 * 1024 Then
                         ' Date and time here follow the current culture, unlike the fixed format
                         ' used by the other track methods.
-                        File.WriteAllText(trackFilePath, DateTime.Now.ToShortDateString() & " " & DateTime.Now.ToLongTimeString() & " : " & message & vbCrLf)
+                        System.IO.File.WriteAllText(trackFilePath, DateTime.Now.ToShortDateString() & " " & DateTime.Now.ToLongTimeString() & " : " & message & vbCrLf)
                     Else
-                        File.AppendAllText(trackFilePath, DateTime.Now.ToShortDateString() & " " & DateTime.Now.ToLongTimeString() & " : " & message & vbCrLf)
+                        System.IO.File.AppendAllText(trackFilePath, DateTime.Now.ToShortDateString() & " " & DateTime.Now.ToLongTimeString() & " : " & message & vbCrLf)
                     End If
                 End If
             Catch ex As Exception
@@ -111,7 +111,7 @@ Namespace Model
         Public Shared Function PreviewTrackEnabled() As Boolean
             Try
                 Dim logFilePath As String = PreviewTrackFilePath
-                Return Not String.IsNullOrEmpty(logFilePath) AndAlso File.Exists(logFilePath)
+                Return Not String.IsNullOrEmpty(logFilePath) AndAlso System.IO.File.Exists(logFilePath)
             Catch ex As Exception
                 Return False
             End Try
@@ -129,7 +129,7 @@ Namespace Model
                 SyncLock PreviewLogLock
                     ' Logging never creates preview.log. Deleting the file turns preview logging
                     ' off on the next call.
-                    If Not File.Exists(logFilePath) Then
+                    If Not System.IO.File.Exists(logFilePath) Then
                         Return
                     End If
                     Dim fileInfo As New FileInfo(logFilePath)
@@ -137,11 +137,11 @@ Namespace Model
                     ' by a one-line truncation marker, and the current message is still appended
                     ' after the marker.
                     If fileInfo IsNot Nothing AndAlso fileInfo.Length > PREVIEW_LOG_MAX_SIZE_MB * 1024 * 1024 Then
-                        File.WriteAllText(logFilePath, DateTime.Now.ToString("MM/dd/yyyy hh:mm:ss.fff tt") & " : log truncated, size limit " & PREVIEW_LOG_MAX_SIZE_MB.ToString() & " MB reached" & vbCrLf)
+                        System.IO.File.WriteAllText(logFilePath, DateTime.Now.ToString("MM/dd/yyyy hh:mm:ss.fff tt") & " : log truncated, size limit " & PREVIEW_LOG_MAX_SIZE_MB.ToString() & " MB reached" & vbCrLf)
                     End If
                     ' Each line gets a 12-hour time with milliseconds and AM/PM, then the managed
                     ' thread id, e.g. "[T7]".
-                    File.AppendAllText(logFilePath, DateTime.Now.ToString("MM/dd/yyyy hh:mm:ss.fff tt") & " [T" & Threading.Thread.CurrentThread.ManagedThreadId.ToString() & "] " & message & vbCrLf)
+                    System.IO.File.AppendAllText(logFilePath, DateTime.Now.ToString("MM/dd/yyyy hh:mm:ss.fff tt") & " [T" & Threading.Thread.CurrentThread.ManagedThreadId.ToString() & "] " & message & vbCrLf)
                 End SyncLock
             Catch ex As Exception
                 'nothing
@@ -238,7 +238,7 @@ Namespace Model
                 End If
 
                 Dim trackFilePath As String = Path.Combine(Path.GetDirectoryName([Assembly].GetExecutingAssembly().GetName().CodeBase.Replace("file:///", "").Replace("\", "/")), debugFileName)
-                If File.Exists(trackFilePath) Then
+                If System.IO.File.Exists(trackFilePath) Then
                     Debug_CasheExistsDebugFilesAddValue(debugFileName, True)
                     Return True
                 Else
@@ -332,7 +332,7 @@ Namespace Model
                     Return String.Empty
                 End If
                 Dim debugFilePath As String = Path.Combine(Path.GetDirectoryName([Assembly].GetExecutingAssembly().GetName().CodeBase.Replace("file:///", "").Replace("\", "/")), debugFileName)
-                If Not File.Exists(debugFilePath) Then
+                If Not System.IO.File.Exists(debugFilePath) Then
                     Return String.Empty
                 End If
 
@@ -485,13 +485,13 @@ Namespace Model
                 ' This writes only to an existing file. It returns the full path when a line was
                 ' written and empty otherwise.
                 Dim trackFilePath As String = Path.Combine(Path.GetDirectoryName([Assembly].GetExecutingAssembly().GetName().CodeBase.Replace("file:///", "").Replace("\", "/")), trackFileName)
-                If File.Exists(trackFilePath) Then
+                If System.IO.File.Exists(trackFilePath) Then
                     Dim fileInfo As New FileInfo(trackFilePath)
                     ' Same 3 MB replace-instead-of-append rule as Track(message).
                     If fileInfo IsNot Nothing AndAlso fileInfo.Length > 3 * 1024 * 1024 Then
-                        File.WriteAllText(trackFilePath, DateTime.Now.ToString("MM/dd/yyyy hh:mm:ss.fff tt") & " : " & message & vbCrLf)
+                        System.IO.File.WriteAllText(trackFilePath, DateTime.Now.ToString("MM/dd/yyyy hh:mm:ss.fff tt") & " : " & message & vbCrLf)
                     Else
-                        File.AppendAllText(trackFilePath, DateTime.Now.ToString("MM/dd/yyyy hh:mm:ss.fff tt") & " : " & message & vbCrLf)
+                        System.IO.File.AppendAllText(trackFilePath, DateTime.Now.ToString("MM/dd/yyyy hh:mm:ss.fff tt") & " : " & message & vbCrLf)
                     End If
                     Return trackFilePath
                 End If
@@ -514,12 +514,12 @@ Namespace Model
                 End If
 
                 Dim trackFilePath As String = Path.Combine(Path.GetDirectoryName([Assembly].GetExecutingAssembly().GetName().CodeBase.Replace("file:///", "").Replace("\", "/")), trackFileName)
-                If File.Exists(trackFilePath) Then
+                If System.IO.File.Exists(trackFilePath) Then
                     Dim fileInfo As New FileInfo(trackFilePath)
                     If fileInfo IsNot Nothing AndAlso fileInfo.Length > 3 * 1024 * 1024 Then
-                        File.WriteAllText(trackFilePath, DateTime.Now.ToString("MM/dd/yyyy hh:mm:ss.fff tt") & " : " & message & vbCrLf)
+                        System.IO.File.WriteAllText(trackFilePath, DateTime.Now.ToString("MM/dd/yyyy hh:mm:ss.fff tt") & " : " & message & vbCrLf)
                     Else
-                        File.AppendAllText(trackFilePath, DateTime.Now.ToString("MM/dd/yyyy hh:mm:ss.fff tt") & " : " & message & vbCrLf)
+                        System.IO.File.AppendAllText(trackFilePath, DateTime.Now.ToString("MM/dd/yyyy hh:mm:ss.fff tt") & " : " & message & vbCrLf)
                     End If
                     Return trackFilePath
                 End If

@@ -178,8 +178,8 @@ Namespace Model
           Dim foundedFiles = Directory.GetFiles(CacheFilesPath, fileMask)
           If foundedFiles.Length > 0 Then
             filePath = foundedFiles(0)
-            If Not String.IsNullOrEmpty(filePath) AndAlso File.Exists(filePath) Then
-              imgData = File.ReadAllBytes(filePath)
+            If Not String.IsNullOrEmpty(filePath) AndAlso System.IO.File.Exists(filePath) Then
+              imgData = System.IO.File.ReadAllBytes(filePath)
             End If
           End If
         End If
@@ -236,7 +236,7 @@ Namespace Model
           Else
             data = ImageToBytes(bm)
           End If
-          File.WriteAllBytes(filename, data)
+          System.IO.File.WriteAllBytes(filename, data)
         End If
       Catch ex As Exception
         Dim eLog As String = "13500802"
@@ -321,10 +321,10 @@ Namespace Model
 
     Private Shared Function GetLastUpdatedSqlDateFromXml(ByVal provider As Provider) As Double
       Dim lastUpdatedSqlFloat As Double = 0.0
-      If File.Exists(OfflineXmlFilePath) Then
+      If System.IO.File.Exists(OfflineXmlFilePath) Then
         ' The decimal separator may be a comma or a dot because the XML value is written with the
         ' current culture's number format. A missing file gives 0.0.
-        lastUpdatedSqlFloat = GartaNia.Fundamentals.Functions.[Double].ParseString(System.Text.RegularExpressions.Regex.Match(File.ReadAllText(OfflineXmlFilePath), "(?<=\<cachedData\s+lastModified="")\d+([,.]\d+)?(?="">)").Value, 0.0)
+        lastUpdatedSqlFloat = GartaNia.Fundamentals.Functions.[Double].ParseString(System.Text.RegularExpressions.Regex.Match(System.IO.File.ReadAllText(OfflineXmlFilePath), "(?<=\<cachedData\s+lastModified="")\d+([,.]\d+)?(?="">)").Value, 0.0)
       End If
       Return lastUpdatedSqlFloat
     End Function
@@ -390,7 +390,7 @@ Namespace Model
 
       ' Update linkedPicture.xml file
       Dim xmlData As String = String.Format("<?xml version=""1.0"" encoding=""utf-8""?><cachedData lastModified=""{0}""></cachedData>", newLastUpdatedUtc.AddDays(-2.0).ToOADate())
-      File.WriteAllText(OfflineXmlFilePath, xmlData)
+      System.IO.File.WriteAllText(OfflineXmlFilePath, xmlData)
     End Sub
 
     Private Shared Sub ClearOutdatedCacheFiles(ByVal provider As Provider, ByVal lastUpdatedUtc_SqlFloat As Double)
@@ -409,7 +409,7 @@ Namespace Model
           End Try
         Next
 
-        If File.Exists(OfflineXmlFilePath) Then
+        If System.IO.File.Exists(OfflineXmlFilePath) Then
           File.Delete(OfflineXmlFilePath)
         End If
       End If

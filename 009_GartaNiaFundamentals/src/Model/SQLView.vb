@@ -117,7 +117,7 @@ Namespace Model
     End Property
     Public ReadOnly Property LanguageDisplayName() As String
       Get
-        Dim displayLanguage As GartaNia.Fundamentals.Model.Localization.Language = GartaNia.Fundamentals.Model.Localization.Language.DisplayName(Me._Language)
+        Dim displayLanguage As String = GartaNia.Fundamentals.Model.Localization.Language.DisplayName(Me._Language)
         Return Label.GetLabel(displayLanguage, MyBase.Provider)
       End Get
     End Property

@@ -649,7 +649,7 @@ Namespace Model
             If currentElement.Name <> GetType(Search).Name Then Throw New ArgumentException(String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", GetType(Search).Name, currentElement.Name))
 
             Dim Filter As New SearchFilter.SearchFilter(provider)
-            Filter = SearchFilter.SearchFilter.FromXml(provider, currentElement)
+            Filter = GartaNia.Fundamentals.Model.SearchFilter.SearchFilter.FromXml(provider, currentElement)
 
             ' The constructor copies every preference value through GetPreferences, and the
             ' assignments below then overwrite them, so saved attributes win over current

@@ -154,7 +154,10 @@ Public Class SearchLogItem
 End Class
 
 Public Class FilterItem
-    Public Sub New(fieldCaption As String, firstValue As String, secondValue As String)
+    ''' <summary>
+    ''' A filter of one value leaves secondValue out; it is then Nothing.
+    ''' </summary>
+    Public Sub New(fieldCaption As String, firstValue As String, Optional secondValue As String = Nothing)
         Me.FieldCaption = fieldCaption
         Me.FirstValue = firstValue
         Me.SecondValue = secondValue
@@ -169,7 +172,7 @@ Public Class FilterItem
     ''' </summary>
     Public Shared Function CreateArrayFromItem(fieldCaption As String,
                                                firstValue As String,
-                                               secondValue As String) _
+                                               Optional secondValue As String = Nothing) _
         As List(Of FilterItem)
         Return New List(Of FilterItem) From {New FilterItem(fieldCaption, firstValue, secondValue)}
     End Function

@@ -85,7 +85,7 @@ Public Class LanguageHashTable
 		If (Not String.IsNullOrEmpty(trackDebugInfo.Trim)) Then
 			Try
 				Dim prefixException As String = "117251 0601"
-				Debug_TrackAboutWrongLabelHashTable(Settings.SharedProvider, prefixException, "105508 01" & vbCrLf & trackDebugInfo.Trim, ExceptionType.Server, False)
+				Debug_TrackAboutWrongLabelHashTable(Global.GartaNia.Fundamentals.Model.Settings.SharedProvider, prefixException, "105508 01" & vbCrLf & trackDebugInfo.Trim, ExceptionType.Server, False)
 			Catch
 				' Suppress any exceptions
 			End Try
@@ -105,8 +105,8 @@ Public Class LanguageHashTable
 			If (provider IsNot Nothing AndAlso Not TypeOf provider Is Model.Providers.Offline.Provider) Then realProvider = provider
 
 			If (realProvider Is Nothing) Then
-				If Not Settings.SharedProvider Is Nothing Then
-					realProvider = Settings.SharedProvider
+				If Not Global.GartaNia.Fundamentals.Model.Settings.SharedProvider Is Nothing Then
+					realProvider = Global.GartaNia.Fundamentals.Model.Settings.SharedProvider
 				ElseIf Not Model.Provider.SharedOnlineProvider Is Nothing Then
 					realProvider = Model.Provider.SharedOnlineProvider
 					prefixException &= vbCrLf & "117251 0603"

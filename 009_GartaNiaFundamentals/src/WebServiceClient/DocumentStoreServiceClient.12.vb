@@ -96,7 +96,7 @@ Namespace WebServiceClient
             ' Send the request
             Dim result = Await SendJsonPostRequestAsync(Of CopyTemplateOfficeDocument_CloudVersionRequest, String)("CopyTemplateOfficeDocument_CloudVersion", request, False, "d", Nothing).ConfigureAwait(False)
 
-            ' Convert.FromBase64String throws on Nothing, so a missing value from the service is
+            ' System.Convert.FromBase64String throws on Nothing, so a missing value from the service is
             ' handed back as Nothing instead of an empty array.
             If result.Value Is Nothing Then
                 Return Nothing
@@ -108,7 +108,7 @@ Namespace WebServiceClient
         End Function
 
         Public Async Function SaveByteArrayToPathAsync(fullPath As String, array As Byte()) As Task
-            ' A Nothing array is sent as Nothing because Convert.ToBase64String throws on it; an
+            ' A Nothing array is sent as Nothing because System.Convert.ToBase64String throws on it; an
             ' empty array is sent as an empty string.
             Dim request = New SaveByteArrayToPathRequest() With
                 {
@@ -130,7 +130,7 @@ Namespace WebServiceClient
             Dim result = Await SendJsonPostRequestAsync(Of GetDocumentContentRequest, String)("GetDocumentContent", request, False, "d", Nothing).ConfigureAwait(False)
 
             ' As with the cloud template copy, Nothing passes through rather than reaching
-            ' Convert.FromBase64String.
+            ' System.Convert.FromBase64String.
             If result.Value Is Nothing Then
                 Return Nothing
             End If

@@ -33,7 +33,7 @@ Partial Public Class DocumentStoreServiceClient
         Await Me.SendJsonPostRequestAsync(Of ImplementMSOPpropertiesRequest, Object)("ImplementMSOPproperties", request, False, "d", Nothing).ConfigureAwait(False)
     End Function
     Public Async Function SaveFileAsync(ByVal byteData As Byte(), ByVal pathTosave As String) As Task(Of String)
-        ' Convert.ToBase64String throws on Nothing, so a missing buffer is sent as Nothing
+        ' System.Convert.ToBase64String throws on Nothing, so a missing buffer is sent as Nothing
         ' instead. Three bytes {1, 2, 3} become the four characters "AQID".
         Dim request = New SaveFileRequest With {
             .byteData = If(byteData Is Nothing, Nothing, System.Convert.ToBase64String(byteData)),

@@ -59,7 +59,7 @@ Partial Public Class DocumentStoreServiceClient
         Dim result = Await SendJsonPostRequestAsync(Of ConvertToXmlRequest, String)("ConvertToXml", request, False, "d", Nothing).ConfigureAwait(False)
 
         ' The service returns the XML as a Base64 string. A Nothing value is passed back as
-        ' Nothing and not decoded, because Convert.FromBase64String throws on a null argument.
+        ' Nothing and not decoded, because System.Convert.FromBase64String throws on a null argument.
         If result.Value Is Nothing Then
             Return Nothing
         End If

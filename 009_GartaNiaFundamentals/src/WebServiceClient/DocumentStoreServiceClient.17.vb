@@ -87,13 +87,13 @@ Partial Public Class DocumentStoreServiceClient
         Dim result As HttpResult(Of String) = Await SendJsonPostRequestAsync(Of Copy_CloudVersionRequest, String)("Copy_CloudVersion", request, False, "d", Nothing).ConfigureAwait(False)
 
         ' A null value is passed on as Nothing rather than decoded, because
-        ' Convert.FromBase64String throws ArgumentNullException on null. Callers must therefore
+        ' System.Convert.FromBase64String throws ArgumentNullException on null. Callers must therefore
         ' check for Nothing as well as for an empty array.
         If result.Value Is Nothing Then
             Return Nothing
         End If
 
-        ' Convert.FromBase64String throws FormatException if the text is not valid base64. An
+        ' System.Convert.FromBase64String throws FormatException if the text is not valid base64. An
         ' empty string decodes to a zero-length array. Decoding needs the whole string in memory:
         ' a 3,000-byte file arrives as 4,000 characters.
         Return System.Convert.FromBase64String(result.Value)

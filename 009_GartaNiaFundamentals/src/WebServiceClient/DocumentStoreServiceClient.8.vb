@@ -27,7 +27,7 @@ Namespace WebServiceClient
       }
       Dim result = (Await SendJsonPostRequestAsync(Of StreamFileRequest, String)("StreamFile", postContent, False, "d", Nothing).ConfigureAwait(False))
 
-      ' A null reply is returned to the caller as Nothing, because Convert.FromBase64String throws
+      ' A null reply is returned to the caller as Nothing, because System.Convert.FromBase64String throws
       ' on null.
       If result.Value Is Nothing Then
         Return Nothing
@@ -40,7 +40,7 @@ Namespace WebServiceClient
     End Function
 
     Public Async Function CreateDocumentFromBytesAsync(destinationPath As String, documentBytes As Byte()) As Task(Of Boolean)
-      ' Null bytes are sent as a null field because Convert.ToBase64String throws on null.
+      ' Null bytes are sent as a null field because System.Convert.ToBase64String throws on null.
       Dim postContent = New CreateDocumentFromBytesRequest() With {
         .destinationPath = destinationPath,
         .documentBytes = If(documentBytes IsNot Nothing, System.Convert.ToBase64String(documentBytes), Nothing)

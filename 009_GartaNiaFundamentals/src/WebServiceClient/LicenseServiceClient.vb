@@ -181,7 +181,7 @@ Namespace WebServiceClient
         Public Function StoreGartaNiaVersionNew(customerName As String, encryptedDatabaseName() As Byte, version As String) As Integer
 
             ' The database name arrives as bytes and is only Base64-encoded, not passed through
-            ' EncryptToBase64. A Nothing array makes Convert.ToBase64String throw
+            ' EncryptToBase64. A Nothing array makes System.Convert.ToBase64String throw
             ' ArgumentNullException. A 32-byte array becomes a 44-character string.
             Dim request As New StoreGartaNiaVersionNewRequest With {.CustomerName = customerName.EncryptToBase64,
                                                                     .EncryptedDatabaseName = System.Convert.ToBase64String(encryptedDatabaseName),

@@ -40,47 +40,13 @@ Namespace My.Resources
                 resourceCulture = value
             End Set
         End Property
-
-        ''' <summary>
-        ''' The pictures of this part came without their .resx: a resource that is absent gives a blank
-        ''' placeholder of the size its name tells (32x32, else 16x16).
-        ''' </summary>
-        Private Function GetPicture(ByVal name As String) As Object
-            Dim obj As Object = Nothing
-            Try
-                obj = ResourceManager.GetObject(name, resourceCulture)
-            Catch ex As Global.System.Resources.MissingManifestResourceException
-            End Try
-            If obj Is Nothing Then
-                Dim side As Integer = If(name.EndsWith("32x32"), 32, 16)
-                obj = New Global.System.Drawing.Bitmap(side, side)
-            End If
-            Return obj
-        End Function
-
-        ''' <summary>
-        ''' The icon came without its .resx: an absent icon gives a blank 32x32 placeholder.
-        ''' </summary>
-        Private Function GetIcon(ByVal name As String) As Object
-            Dim obj As Object = Nothing
-            Try
-                obj = ResourceManager.GetObject(name, resourceCulture)
-            Catch ex As Global.System.Resources.MissingManifestResourceException
-            End Try
-            If obj Is Nothing Then
-                Using blank As New Global.System.Drawing.Bitmap(32, 32)
-                    obj = Global.System.Drawing.Icon.FromHandle(blank.GetHicon())
-                End Using
-            End If
-            Return obj
-        End Function
         
         '''<summary>
         '''  Sucht eine lokalisierte Ressource vom Typ System.Drawing.Icon ähnlich wie (Symbol).
         '''</summary>
         Friend ReadOnly Property GartaNia() As System.Drawing.Icon
             Get
-                Dim obj As Object = GetIcon("GartaNia")
+                Dim obj As Object = ResourceManager.GetObject("GartaNia", resourceCulture)
                 Return CType(obj,System.Drawing.Icon)
             End Get
         End Property
@@ -90,7 +56,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property Media_Pause_16x16() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = GetPicture("Media_Pause_16x16")
+                Dim obj As Object = ResourceManager.GetObject("Media_Pause_16x16", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
@@ -100,7 +66,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property Media_Play_16x16() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = GetPicture("Media_Play_16x16")
+                Dim obj As Object = ResourceManager.GetObject("Media_Play_16x16", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
@@ -110,7 +76,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property navigate_beginning_16x16() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = GetPicture("navigate_beginning_16x16")
+                Dim obj As Object = ResourceManager.GetObject("navigate_beginning_16x16", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
@@ -120,7 +86,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property navigate_end_16x16() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = GetPicture("navigate_end_16x16")
+                Dim obj As Object = ResourceManager.GetObject("navigate_end_16x16", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
@@ -130,7 +96,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property navigate_left_16x16() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = GetPicture("navigate_left_16x16")
+                Dim obj As Object = ResourceManager.GetObject("navigate_left_16x16", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
@@ -140,7 +106,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property navigate_right_16x16() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = GetPicture("navigate_right_16x16")
+                Dim obj As Object = ResourceManager.GetObject("navigate_right_16x16", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
@@ -150,7 +116,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property Slideshow_Next_Slide_32x32() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = GetPicture("Slideshow_Next_Slide_32x32")
+                Dim obj As Object = ResourceManager.GetObject("Slideshow_Next_Slide_32x32", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
@@ -160,7 +126,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property Slideshow_Pause_32x32() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = GetPicture("Slideshow_Pause_32x32")
+                Dim obj As Object = ResourceManager.GetObject("Slideshow_Pause_32x32", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
@@ -170,7 +136,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property Slideshow_Previous_Slide_32x32() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = GetPicture("Slideshow_Previous_Slide_32x32")
+                Dim obj As Object = ResourceManager.GetObject("Slideshow_Previous_Slide_32x32", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
@@ -180,7 +146,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property Slideshow_Properties_Gear_32x32() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = GetPicture("Slideshow_Properties_Gear_32x32")
+                Dim obj As Object = ResourceManager.GetObject("Slideshow_Properties_Gear_32x32", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
@@ -190,7 +156,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property Slideshow_Rewind_To_Start_Button_32x32() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = GetPicture("Slideshow_Rewind_To_Start_Button_32x32")
+                Dim obj As Object = ResourceManager.GetObject("Slideshow_Rewind_To_Start_Button_32x32", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property

@@ -18,13 +18,11 @@ Partial Class GartaNiaExplorer
     Friend WithEvents JournalPanel As DevComponents.DotNetBar.NavigationPanePanel
     Friend WithEvents JournalButtonItem As GartaNia.Client.GartaNiaRibbonButton
     Friend WithEvents NavigationPanePanel1 As DevComponents.DotNetBar.NavigationPanePanel
-    Friend WithEvents SearchButtonItem As GartaNia.Client.GartaNiaRibbonButton
     Friend WithEvents ExpandableSplitter1 As GartaNia.Client.UserControls.TransparentSplitter
     Friend WithEvents DocumentAreaTableLayoutPanel As System.Windows.Forms.TableLayoutPanel
     Friend WithEvents ExplorerTreeViewPathSelector As DevComponents.DotNetBar.CrumbBar
     Friend WithEvents BackForwardNavigationControl As GartaNia.Client.Controls.BackForwardNavigation
     Friend WithEvents SearchRibbonPanel As DevComponents.DotNetBar.RibbonPanel
-    Friend WithEvents SearchTabItem As DevComponents.DotNetBar.RibbonTabItem
     Friend WithEvents MainStartContainer As DevComponents.DotNetBar.ItemContainer
     Friend WithEvents UpperStartContainer As DevComponents.DotNetBar.ItemContainer
     Friend WithEvents RightMainStartContainer As DevComponents.DotNetBar.ItemContainer
@@ -33,16 +31,9 @@ Partial Class GartaNiaExplorer
     Friend WithEvents ExitButton As GartaNia.Client.GartaNiaRibbonButton
     Friend WithEvents SearchNavigationRibbonBar As DevComponents.DotNetBar.RibbonBar
     Friend WithEvents SelectPageResultSearchItemContainer As DevComponents.DotNetBar.ItemContainer
-    Friend WithEvents PageComboBox As DevComponents.DotNetBar.ComboBoxItem
-    Friend WithEvents PageNavigatorSearchResultItemContainer As DevComponents.DotNetBar.ItemContainer
-    Friend WithEvents FirstPageButton As GartaNia.Client.GartaNiaRibbonButton
-    Friend WithEvents PreviousPageButton As GartaNia.Client.GartaNiaRibbonButton
-    Friend WithEvents NextPageButton As GartaNia.Client.GartaNiaRibbonButton
-    Friend WithEvents LastPageButton As GartaNia.Client.GartaNiaRibbonButton
     Friend WithEvents SearchSettingsRibbonBar As DevComponents.DotNetBar.RibbonBar
     Friend WithEvents ItemsPerPageContainer As DevComponents.DotNetBar.ItemContainer
     Friend WithEvents ItemsPerPageLabel As DevComponents.DotNetBar.LabelItem
-    Friend WithEvents ItemsComboBox As DevComponents.DotNetBar.ComboBoxItem
     Friend WithEvents SearchResultSortSettingContainer As DevComponents.DotNetBar.ItemContainer
     Friend WithEvents SortByLabel As DevComponents.DotNetBar.LabelItem
 End Class

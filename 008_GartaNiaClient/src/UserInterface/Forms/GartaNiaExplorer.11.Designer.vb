@@ -2,13 +2,11 @@ Namespace UserInterface.Forms
 Partial Class GartaNiaExplorer
     Inherits GartaNia.Client.UserInterface.BaseClasses.FormBase
 
-    Friend WithEvents SortComboBox As DevComponents.DotNetBar.ComboBoxItem
     Friend WithEvents ComboItem1 As DevComponents.Editors.ComboItem
     Friend WithEvents ComboItem2 As DevComponents.Editors.ComboItem
     Friend WithEvents ComboItem3 As DevComponents.Editors.ComboItem
     Friend WithEvents ComboItem4 As DevComponents.Editors.ComboItem
     Friend WithEvents ComboItem5 As DevComponents.Editors.ComboItem
-    Friend WithEvents ComboItem6 As DevComponents.Editors.ComboItem
     Friend WithEvents ComboItem7 As DevComponents.Editors.ComboItem
     Friend WithEvents ComboItem8 As DevComponents.Editors.ComboItem
     Friend WithEvents ComboItem9 As DevComponents.Editors.ComboItem

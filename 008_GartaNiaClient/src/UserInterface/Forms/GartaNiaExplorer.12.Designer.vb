@@ -22,7 +22,6 @@ Partial Class GartaNiaExplorer
     Friend WithEvents MinimizeRibbonButtonItem As GartaNia.Client.GartaNiaRibbonButton
     Friend WithEvents GartaNiaExplorerNotifyIcon As System.Windows.Forms.NotifyIcon
     Friend WithEvents SearchRibbonBar As DevComponents.DotNetBar.RibbonBar
-    Friend WithEvents SearchListAllButtonItem As GartaNia.Client.GartaNiaRibbonButton
     Friend WithEvents DebugFormWorker As System.ComponentModel.BackgroundWorker
     Friend WithEvents RecycleBinRibbonPanel As DevComponents.DotNetBar.RibbonPanel
     Friend WithEvents RecycleBinRibbonTabItem As DevComponents.DotNetBar.RibbonTabItem
@@ -33,7 +32,6 @@ Partial Class GartaNiaExplorer
     Friend WithEvents DeletePermanentlyButtonItem As GartaNia.Client.GartaNiaRibbonButton
     Friend WithEvents MRUItemContainer As DevComponents.DotNetBar.ItemContainer
 
-    Friend WithEvents ViewBar As DevComponents.DotNetBar.Bar
     Friend WithEvents DocumentViewButtonItem As GartaNia.Client.GartaNiaRibbonButton
     Friend WithEvents FileViewButtonItem As GartaNia.Client.GartaNiaRibbonButton
     Friend WithEvents ABMoveVCardMergeUsersAddAttDettContainer As DevComponents.DotNetBar.ItemContainer

@@ -4,7 +4,6 @@ Namespace UserInterface.Forms
 Partial Public Class GartaNiaExplorer
     Inherits BaseClasses.FormBase
 
-    Friend WithEvents ParentFileControl As GartaNia.Client.UserInterface.ExplorerControls.ParentFileControl
     Friend WithEvents CustomExplorerViewButton As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents DefaultSortingButton As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents MailListHelpRibbonBar As DevComponents.DotNetBar.RibbonBar

@@ -27,7 +27,6 @@ Partial Class GartaNiaExplorer
     Friend WithEvents buttonOldStyles As DevComponents.DotNetBar.ButtonItem
     Friend WithEvents SearchResultNumberSettingContainer As DevComponents.DotNetBar.ItemContainer
     Friend WithEvents SearchResultNumberLabel As DevComponents.DotNetBar.LabelItem
-    Friend WithEvents SearchResultNumberComboBox As DevComponents.DotNetBar.ComboBoxItem
     Friend WithEvents ShowHideViewBarPictureBox As System.Windows.Forms.PictureBox
     Friend WithEvents LayoutControlForViewBarAndCrumbBar As TableLayoutPanel
     Friend WithEvents AlertNotificationsButtonItem As DevComponents.DotNetBar.ButtonItem
@@ -38,7 +37,6 @@ Partial Class GartaNiaExplorer
     Friend WithEvents ShowVersionButtonItem As GartaNia.Client.GartaNiaRibbonButton
     Friend WithEvents PropertiesButtonItem As GartaNia.Client.GartaNiaRibbonButton
     Friend WithEvents VersionsButtonItem As GartaNia.Client.GartaNiaRibbonButton
-    Friend WithEvents DeleteButtonItem As GartaNia.Client.GartaNiaRibbonButton
     Friend WithEvents PdfButtonItem As GartaNia.Client.GartaNiaRibbonButton
 End Class
 End Namespace

@@ -8,7 +8,6 @@ Partial Class GartaNiaExplorer
     Friend WithEvents CopyToClipBoardButtonItem As GartaNiaRibbonButton
 
     Friend WithEvents RequestSigningButtonItem As GartaNiaRibbonButton
-    Friend WithEvents RefreshButtonItem As GartaNiaRibbonButton
     Friend WithEvents RibbonDesignerButtonItem As GartaNiaRibbonButton
     Friend WithEvents OrganizationCreateBar As DevComponents.DotNetBar.RibbonBar
     Friend WithEvents NewItemsButton As GartaNiaRibbonButton
@@ -17,12 +16,9 @@ Partial Class GartaNiaExplorer
 
     Friend WithEvents FileCreateButtonItem As GartaNiaRibbonButton
     Friend WithEvents FileShortCutCreateButton As GartaNiaRibbonButton
-    Friend WithEvents FolderFileButtonItem As GartaNiaRibbonButton
     Friend WithEvents NewMediaFolderButtonItem As GartaNiaRibbonButton
     Friend WithEvents NewFormFolderButtonItem As GartaNiaRibbonButton
-    Friend WithEvents NewEmailFolderButtonItem As GartaNiaRibbonButton
     Friend WithEvents NewAgendaFolderButtonItem As GartaNiaRibbonButton
-    Friend WithEvents NewDocumentButton As GartaNiaRibbonButton
     Friend WithEvents DocumentFromTemplateButton As GartaNiaRibbonButton
     Friend WithEvents UploadDocumentButton As GartaNiaRibbonButton
     Friend WithEvents CreateLetterMergeDocumentButton As GartaNiaRibbonButton

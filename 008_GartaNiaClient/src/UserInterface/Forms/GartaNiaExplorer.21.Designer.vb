@@ -22,9 +22,7 @@ Namespace UserInterface.Forms
         Friend WithEvents MailListMessagesFailedButtonItem As GartaNia.Client.GartaNiaRibbonButton
         Public WithEvents GartaNiaNotifyIcon As GartaNiaNotifyIcon
         Friend WithEvents StartUpPage As StartUp.StartUpPage
-        Friend WithEvents FavouriteTabsHolder As Favourite.FavouriteTabsHolder
         Public Property OUItem As OU.OUItem
-        Public _ListSearchResults As OU.OUTreeExplorer
 
         Public ReadOnly Property ListSearchResults() As OU.OUTreeExplorer
             Get
@@ -46,7 +44,6 @@ Namespace UserInterface.Forms
 
 
         Friend WithEvents ContactGroupExplorer As Contact.ContactGroupExplorer
-        Friend WithEvents OUTreeExplorer As OU.OUTreeExplorer
         Friend WithEvents DailyMailExplorer As OU.DailyMailExplorer
     End Class
 End Namespace

@@ -36,7 +36,6 @@ Partial Public Class GartaNiaExplorer
 
     Public SearchResults As Search.SearchResults
     Public AllSearches As Search.ListAllSearchesControl
-    Public AreEventsAllowed As Boolean
     Private LastSearchPreference As Fundamentals.Model.Preferences.SearchUserPreferences
     Private ActiveForm As Form
 

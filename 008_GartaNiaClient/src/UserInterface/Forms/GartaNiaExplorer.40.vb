@@ -18,11 +18,8 @@ Partial Public Class GartaNiaExplorer
 
     Implements IMessageFilter, IHiddableForm, IHotKeysDefinable
 
-    Friend WithEvents OUTree As UI.GartaniaTreeView.OU
     Friend WithEvents MainRibbon As DevComponents.DotNetBar.RibbonControl
-    Friend WithEvents SearchButtonItem As GartaNiaRibbonButton
     Friend WithEvents SearchTabItem As DevComponents.DotNetBar.RibbonTabItem
-    Friend WithEvents PageComboBox As DevComponents.DotNetBar.ComboBoxItem
     Friend WithEvents ItemsComboBox As DevComponents.DotNetBar.ComboBoxItem
     Friend WithEvents SortComboBox As DevComponents.DotNetBar.ComboBoxItem
     Friend WithEvents ComboItem6 As DevComponents.Editors.ComboItem
@@ -32,20 +29,13 @@ Partial Public Class GartaNiaExplorer
     Friend WithEvents FolderFileButtonItem As GartaNiaRibbonButton
     Friend WithEvents NewEmailFolderButtonItem As GartaNiaRibbonButton
     Friend WithEvents NewDocumentButton As GartaNiaRibbonButton
-    Friend WithEvents OUTreeExplorer As OU.OUTreeExplorer
 
 #Region " Search Definitions "
 
 
-    Dim _ListSearchStatistics As Fundamentals.Model.HierachyItems.HierarchyItem
-    Dim _IsListSearchProcessed As Boolean
     Dim SearchResultsMessage As String
-    Dim SearchMoreResultsInfoMessage As String
 
-    Public SearchResults As SearchResults
     Public _ListSearchResults As OU.OUTreeExplorer
-    Public AreEventsAllowed As Boolean
-    Private FirstSearchRunFromPanel As Boolean
 
     ''' <summary>
     ''' Runs the search based on current search preferences
@@ -328,7 +318,6 @@ Partial Public Class GartaNiaExplorer
         AreEventsAllowed = True
     End Sub
 
-    Private LastSearchPreference As SearchUserPreferences
     Private Sub RefreshSearchPreferences()
         ' The filter control's last preference is used only when its list has entries. Otherwise
         ' defaults of no sorting and twenty items per page are loaded.

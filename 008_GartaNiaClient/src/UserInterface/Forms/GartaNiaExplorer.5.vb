@@ -22,7 +22,6 @@ Partial Public Class GartaNiaExplorer
     Inherits GartaNia.Client.UserInterface.BaseClasses.FormBase
     Implements IMessageFilter, IHiddableForm, IHotKeysDefinable
 
-    Public Property RespondToSelect As Boolean
 
 #Region "Override methods"
 

@@ -80,9 +80,7 @@ Namespace UserInterface.Forms
         ''' <summary>
         '''   Used by logging window for logging now
         ''' </summary>
-        Public CalledFromLoggingForm As Boolean = False
 
-        Public DoNotCreateNewTemplateExploreForm As Boolean = False
         ''' <summary>
         '''   if OU tree or explorer has got focus after last tab click
         ''' </summary>
@@ -199,7 +197,6 @@ Namespace UserInterface.Forms
         Public SearchResultHierarhyItems As New  _
             GartaNiaObjectList(Of GartaNia.Fundamentals.Model.HierachyItems.HierarchyItem)
 
-        Private SupressSearchOnSearchCriteriaTypeChange As Boolean = False
 
         Private _SettingSearchResultMaximumNumber As SearchResultNumber = SearchResultNumber.Fifty
 
@@ -355,7 +352,6 @@ Namespace UserInterface.Forms
 
         Private _IsFormListLoaded As Boolean = False
 
-        Public ForceClose As Boolean = False
 
 #End Region
 

@@ -3,20 +3,16 @@ Partial Class GartaNiaExplorer
     Inherits GartaNia.Client.UserInterface.BaseClasses.FormBase
 
     Friend WithEvents JournalTree As UI.GartaniaTreeView.JournalTree
-    Friend WithEvents OUTree As UI.GartaniaTreeView.OU
 
     Friend WithEvents ContactTree As UI.GartaniaTreeView.ContactTypeTreeView
 
-    Friend WithEvents MainRibbon As DevComponents.DotNetBar.RibbonControl
 
     Friend WithEvents OrganizationRibbonPanel As DevComponents.DotNetBar.RibbonPanel
-    Friend WithEvents OrganisationTab As DevComponents.DotNetBar.RibbonTabItem
     Friend WithEvents OrganizationActionRibbonBar As DevComponents.DotNetBar.RibbonBar
     Friend WithEvents TaxonomiRibbonPanel As DevComponents.DotNetBar.RibbonPanel
     Friend WithEvents MailListRibbonPanel As DevComponents.DotNetBar.RibbonPanel
     Friend WithEvents JournalRibbonBar As DevComponents.DotNetBar.RibbonBar
     Friend WithEvents JournalEditButtonItem As GartaNia.Client.GartaNiaRibbonButton
-    Friend WithEvents JournalDeleteButtonItem As GartaNia.Client.GartaNiaRibbonButton
     Friend WithEvents JournalRefreshButtonItem As GartaNia.Client.GartaNiaRibbonButton
 
     Friend WithEvents JournalRibbonTabItem As DevComponents.DotNetBar.RibbonTabItem
@@ -27,7 +23,6 @@ Partial Class GartaNiaExplorer
     Friend WithEvents ABSendRibbonBar As DevComponents.DotNetBar.RibbonBar
     Friend WithEvents ABFilterRibbonBar As DevComponents.DotNetBar.RibbonBar
     Friend WithEvents ABPropertiesButtonItem As GartaNia.Client.GartaNiaRibbonButton
-    Friend WithEvents ABDeleteButtonItem As GartaNia.Client.GartaNiaRibbonButton
     Friend WithEvents ABRefreshButtonItem As GartaNia.Client.GartaNiaRibbonButton
     Friend WithEvents ABCreateRibbonBar As DevComponents.DotNetBar.RibbonBar
     Friend WithEvents ABPermissionsRibbonBar As DevComponents.DotNetBar.RibbonBar

@@ -153,7 +153,6 @@ Namespace UserInterface.Forms
 
 #Region "MediaExplorer"
 
-        Friend WithEvents MediaExplorer As GartaNia.Client.UserInterface.MediaExplorer
 
 #End Region
 
@@ -262,14 +261,10 @@ Namespace UserInterface.Forms
         Private AutoScrollMRUFileExplorer As MostRecentlyUsedFile
         Private _dropTarget As AsyncDropTarget
         Private _SearchMailListUserPreferences As SearchMailListUserPreferences
-        Private _ListSearchStatistics As Fundamentals.Model.HierachyItems.HierarchyItem
-        Private _IsListSearchProcessed As Boolean
         Private _SearchResultViewId As Integer
         Private _SearchResultViewName As String
         Private _LastSearch As Fundamentals.Model.Search
         Private _SupressSearchOnSearchCriteriaTypeChange As Boolean
-        Private SearchResultsMessage As String
-        Private SearchMoreResultsInfoMessage As String
         Private Const OUTLOOK_COLOR_STYLE_NAME As String = "OutlookColorStyleName"
         Friend WithEvents TaskList As Task.TaskExplorer
         Friend WithEvents AlertExplorer As Alert.AlertExplorer
@@ -383,8 +378,6 @@ Namespace UserInterface.Forms
         Private JournalListItem As Fundamentals.Model.HierachyItems.HierarchyItem
         Private Notification As Fundamentals.Model.Notification.Notification
         Private DocumentFlow As Fundamentals.Model.DocumentFlow
-        Public SearchResults As Search.SearchResults
-        Public AllSearches As Search.ListAllSearchesControl
         Friend WithEvents JournalTreeExplorer As UserInterface.HierarchyItemExplorer
         Friend WithEvents MailListDocumentExplorer As OU.OUTreeExplorer
         Friend WithEvents EPElementsExplorer As ExternalPublish.ExternalPublishedElementsExplorer
@@ -399,13 +392,11 @@ Namespace UserInterface.Forms
         Private _RecordId As String
         Private DocumentVersionId As String
         Friend IsFirstInstance As Boolean
-        Private LastSearchPreference As SearchUserPreferences
         ''' <summary>
         ''' This private field hides the shared Form.ActiveForm inside this class. An unqualified
         ''' ActiveForm here reads the field, so Form.ActiveForm must be written out in full to get
         ''' the application's active form.
         ''' </summary>
-        Private ActiveForm As Form
         Private HierarchyItems As GartaNiaObjectList(Of Fundamentals.Model.HierachyItems.HierarchyItem)
         ''' <summary>
         ''' Windows message 0x1C. It is sent when a window of another application is about to be

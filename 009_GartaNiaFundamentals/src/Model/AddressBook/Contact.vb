@@ -2920,8 +2920,8 @@ Namespace Model.AddressBook
             Dim client As Provider = Nothing
             ' A web-service provider is cloned for this call and the clone is disposed afterwards;
             ' other providers are used directly.
-            If TypeOf provider Is WebService.Provider Then
-                client = DirectCast(provider, WebService.Provider).Clone
+            If TypeOf provider Is GartaNia.Fundamentals.Model.Providers.WebService.Provider Then
+                client = DirectCast(provider, GartaNia.Fundamentals.Model.Providers.WebService.Provider).Clone
             End If
             Dim Company As Model.AddressBook.Company
             If client IsNot Nothing Then

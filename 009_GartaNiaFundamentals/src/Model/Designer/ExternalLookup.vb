@@ -162,13 +162,13 @@ Public Class ExternalLookup
 
     Public Shared Function ConvertBooleanToString(ByVal value As Boolean) As String
         If value Then
-            Return Label.GetLabel("@General_Yes")
+            Return GartaNia.Fundamentals.Label.GetLabel("@General_Yes")
         Else
-            Return Label.GetLabel("@General_No")
+            Return GartaNia.Fundamentals.Label.GetLabel("@General_No")
         End If
     End Function
     Public Shared Function ConvertStringToBoolean(ByVal value As String) As Boolean
-        If value = Label.GetLabel("@General_Yes") Then
+        If value = GartaNia.Fundamentals.Label.GetLabel("@General_Yes") Then
             Return True
         Else
             Return False

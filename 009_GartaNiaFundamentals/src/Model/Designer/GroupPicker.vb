@@ -254,7 +254,7 @@ Namespace Model.Designer
             Public Sub New(ByVal id As Integer)
                 Me.Id = id
                 If id = GroupPicker.VALUE_ALL Then
-                    Me.Name = Label.GetLabel("@general_all")
+                    Me.Name = GartaNia.Fundamentals.Label.GetLabel("@general_all")
                 End If
             End Sub
 
@@ -290,7 +290,7 @@ Namespace Model.Designer
                     ' are ignored.
                     If System.Convert.ToInt32(properties(0)) = 0 Then
                         Me.Id = GroupPicker.VALUE_ALL
-                        Me.Name = Label.GetLabel("@general_all")
+                        Me.Name = GartaNia.Fundamentals.Label.GetLabel("@general_all")
                     Else
                         Me.Id = System.Convert.ToInt32(properties(0))
                         Me.Name = properties(1)
@@ -309,7 +309,7 @@ Namespace Model.Designer
                     End If
                 Else
                     Me.Id = GroupPicker.VALUE_ALL
-                    Me.Name = Label.GetLabel("@general_all")
+                    Me.Name = GartaNia.Fundamentals.Label.GetLabel("@general_all")
                 End If
             End Sub
 

@@ -93,7 +93,7 @@ Namespace Model.Designer
         Private _DefaultValue As Integer? = Nothing
         ''' <summary>
         ''' The setter keeps DefaultValueString in step: 42 gives "42", and Nothing gives an empty
-        ''' string through Convert.ToString.
+        ''' string through System.Convert.ToString.
         ''' </summary>
         Public Property DefaultValue As Integer?
             Get

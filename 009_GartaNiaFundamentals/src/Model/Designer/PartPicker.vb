@@ -109,7 +109,7 @@ Namespace Model.Designer
             Public Sub New(id As Integer)
                 Me.Id = id
                 If id = -1 Then
-                    Me.Name = Label.GetLabel("@general_all")
+                    Me.Name = GartaNia.Fundamentals.Label.GetLabel("@general_all")
                 End If
             End Sub
 
@@ -131,17 +131,17 @@ Namespace Model.Designer
 
                     ' An Id of 0 is normalized to -1 with the "all" label. For example,
                     ' "5|||Suppliers" gives Id 5 and Name "Suppliers", while "0|||x" gives Id -1.
-                    ' A non-numeric first part makes Convert.ToInt32 throw FormatException.
+                    ' A non-numeric first part makes System.Convert.ToInt32 throw FormatException.
                     If System.Convert.ToInt32(stringArray(0)) = 0 Then
                         Me.Id = -1
-                        Me.Name = Label.GetLabel("@general_all")
+                        Me.Name = GartaNia.Fundamentals.Label.GetLabel("@general_all")
                     Else
                         Me.Id = System.Convert.ToInt32(stringArray(0))
                         Me.Name = stringArray(1)
                     End If
                 Else
                     Me.Id = -1
-                    Me.Name = Label.GetLabel("@general_all")
+                    Me.Name = GartaNia.Fundamentals.Label.GetLabel("@general_all")
                 End If
             End Sub
 
@@ -352,7 +352,7 @@ Namespace Model.Designer
             End If
 
             If currentElement.HasAttribute(PROPERTYNAME_FILTER) = True Then
-                returnValue.Filter = CType(SerializableObject.GetInteger(currentElement, PROPERTYNAME_FILTER), XamlControl.FilterType)
+                returnValue.Filter = CType(SerializableObject.GetInteger(currentElement, PROPERTYNAME_FILTER), GartaNia.Fundamentals.Objects.Designer.Xaml.XamlControl.FilterType)
             End If
 
             If currentElement.HasAttribute(PROPERTYNAME_HANDLECONTACTSWITHOUTADDRESSTYPE) = True Then
@@ -563,7 +563,7 @@ Namespace Model.Designer
 
         Protected Function ConvertStringToFilter(value As String) As GartaNia.Fundamentals.Objects.Designer.Xaml.XamlControl.FilterType
 
-            Dim result As XamlControl.FilterType
+            Dim result As GartaNia.Fundamentals.Objects.Designer.Xaml.XamlControl.FilterType
 
             ' Cases are matched against localized labels at run time. A string in another language
             ' matches no case, and the result is the zero value of FilterType.

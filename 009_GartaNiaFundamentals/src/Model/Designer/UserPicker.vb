@@ -363,7 +363,7 @@ Namespace Model.Designer
 			End Function
 			Public Sub New(serializedPropertyString As String)
 				' Anything other than exactly two parts, including a name that contains "|||",
-				' becomes "all". A non-numeric id makes Convert.ToInt32 throw.
+				' becomes "all". A non-numeric id makes System.Convert.ToInt32 throw.
 				Dim valuePair As String() = serializedPropertyString.Split(New String() {PropertyDelimiter}, StringSplitOptions.None)
 				If valuePair.Count() = 2 Then
 					If System.Convert.ToInt32(valuePair(0)) = 0 Then

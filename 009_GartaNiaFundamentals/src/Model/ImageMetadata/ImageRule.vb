@@ -204,7 +204,7 @@ Namespace Model.ImageMetadata
         Public Shared Function GetSupportedBaseFieldTypeList() As GartaNia.Fundamentals.Enums.Designer.BaseFieldType()
             ' This is the union of every list GetAvailabelBaseFieldTypeList can return. A field
             ' type added there must also be added here.
-            Dim fieldTypes As New List(Of Designer.BaseFieldType)
+            Dim fieldTypes As New List(Of GartaNia.Fundamentals.Enums.Designer.BaseFieldType)
             With fieldTypes
                 .Add(GartaNia.Fundamentals.Enums.Designer.BaseFieldType.DateField)
                 .Add(GartaNia.Fundamentals.Enums.Designer.BaseFieldType.RealNumberField)

@@ -830,13 +830,13 @@ Namespace Model.Log
                 Dim FullName As String = ""
                 FullName = Path.Combine(AssemblyFolder, "tellme.txt")
 
-                If File.Exists(FullName) Then
+                If System.IO.File.Exists(FullName) Then
                     Dim Info As FileInfo = New FileInfo(FullName)
                     If Info IsNot Nothing AndAlso Info.Length > 2 * 1024 * 1024 Then
-                        File.WriteAllText(FullName,
+                        System.IO.File.WriteAllText(FullName,
                                           string.Format("{0}: {1}", Date.Now.ToString(), message + ControlChars.CrLf))
                     Else
-                        File.AppendAllText(FullName,
+                        System.IO.File.AppendAllText(FullName,
                                            string.Format("{0}: {1}", Date.Now.ToString(), message + ControlChars.CrLf))
                     End If
                 End If

@@ -859,7 +859,7 @@ Inherits GartaNiaObject
             ' The attributes tested here are optional. When one is missing, the constructor
             ' default is kept: 0 for the ids and type, and False for the flags.
             If xmlElement.Attributes("statusId") IsNot Nothing Then .StatusId = SerializableObject.GetInteger(xmlElement, "statusId")
-            If xmlElement.Attributes("type") IsNot Nothing Then .Type = DirectCast(SerializableObject.GetInteger(xmlElement, "type"), DocumentType)
+            If xmlElement.Attributes("type") IsNot Nothing Then .Type = DirectCast(SerializableObject.GetInteger(xmlElement, "type"), Enums.DocumentType)
             If xmlElement.Attributes("isSenderMandatory") IsNot Nothing Then .IsSenderMandatory = SerializableObject.GetBoolean(xmlElement, "isSenderMandatory")
             If xmlElement.Attributes("isAttentionMandatory") IsNot Nothing Then .IsAttentionMandatory = SerializableObject.GetBoolean(xmlElement, "isAttentionMandatory")
             If xmlElement.Attributes("isCopyToMandatory") IsNot Nothing Then .IsCopyToMandatory = SerializableObject.GetBoolean(xmlElement, "isCopyToMandatory")

@@ -237,7 +237,7 @@ Public Class DocumentMailListPart
         ' Parts are grouped by their label text, not by the enum value, so the labels are what
         ' appear in the log.
         Dim previousData As New Dictionary(Of String, Integer)
-        For Each part In previousParts
+        For Each part As DocumentMailListPart In previousParts
             Dim fieldName As String = GetFieldNameForLog(part)
             If previousData.ContainsKey(fieldName) Then
                 previousData(fieldName) += 1
@@ -247,7 +247,7 @@ Public Class DocumentMailListPart
         Next
 
         Dim currentData As New Dictionary(Of String, Integer)
-        For Each part In currentParts
+        For Each part As DocumentMailListPart In currentParts
             Dim fieldName As String = GetFieldNameForLog(part)
             If currentData.ContainsKey(fieldName) Then
                 currentData(fieldName) += 1
@@ -284,7 +284,7 @@ Public Class DocumentMailListPart
             Else
                 ' The counts match, so look for a replacement. A previous part with no current
                 ' part of the same table, record and type means an entry was swapped for another.
-                For Each part In previousParts
+                For Each part As DocumentMailListPart In previousParts
                     Dim fieldName = GetFieldNameForLog(part)
                     If pair.Key = fieldName Then
                         Dim anyPartWithDataExists As Boolean = False
@@ -336,7 +336,7 @@ Public Class DocumentMailListPart
     ''' </summary>
     Private Shared Function GetMailPartsAsString(list As GartaNiaObjectList(Of DocumentMailListPart), stringForCompare As String) As String
         Dim partsAsString As String = ""
-        For Each part In list
+        For Each part As DocumentMailListPart In list
             Dim fieldName = GetFieldNameForLog(part)
             If fieldName = stringForCompare Then
                 If partsAsString.Length > 0 Then partsAsString += ", "
@@ -354,7 +354,7 @@ Public Class DocumentMailListPart
         Dim userParts As New GartaNiaObjectList(Of DocumentMailListPart)
 
         If dailyMailParts IsNot Nothing Then
-            For Each part In dailyMailParts
+            For Each part As DocumentMailListPart In dailyMailParts
                 If part.PartMailListType = PartMailListType.DailyMailUser Then
                     userParts.Add(part)
                 End If

@@ -204,24 +204,24 @@ Namespace Model.Merge
         End If
         If String.IsNullOrEmpty(pattern) Then
           If culture IsNot Nothing Then
-            ret = GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.AddLocalOffsetHours(value, Me.LocalOffsetHoursSummer, Me.LocalOffsetHoursWinter).ToString("d", culture)
+            ret = Global.GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.AddLocalOffsetHours(value, Me.LocalOffsetHoursSummer, Me.LocalOffsetHoursWinter).ToString("d", culture)
           Else
-            ret = GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.AddLocalOffsetHours(value, Me.LocalOffsetHoursSummer, Me.LocalOffsetHoursWinter).ToShortDateString
+            ret = Global.GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.AddLocalOffsetHours(value, Me.LocalOffsetHoursSummer, Me.LocalOffsetHoursWinter).ToShortDateString
           End If
         Else
           ' A pattern the formatter rejects falls back to the short date format, so a bad pattern
           ' never stops the merge.
           Try
             If culture IsNot Nothing Then
-              ret = GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.AddLocalOffsetHours(value, Me.LocalOffsetHoursSummer, Me.LocalOffsetHoursWinter).ToString(pattern, culture)
+              ret = Global.GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.AddLocalOffsetHours(value, Me.LocalOffsetHoursSummer, Me.LocalOffsetHoursWinter).ToString(pattern, culture)
             Else
-              ret = GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.AddLocalOffsetHours(value, Me.LocalOffsetHoursSummer, Me.LocalOffsetHoursWinter).ToString(pattern, Globalization.CultureInfo.CurrentCulture)
+              ret = Global.GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.AddLocalOffsetHours(value, Me.LocalOffsetHoursSummer, Me.LocalOffsetHoursWinter).ToString(pattern, Globalization.CultureInfo.CurrentCulture)
             End If
           Catch
             If culture IsNot Nothing Then
-              ret = GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.AddLocalOffsetHours(value, Me.LocalOffsetHoursSummer, Me.LocalOffsetHoursWinter).ToString("d", culture)
+              ret = Global.GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.AddLocalOffsetHours(value, Me.LocalOffsetHoursSummer, Me.LocalOffsetHoursWinter).ToString("d", culture)
             Else
-              ret = GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.AddLocalOffsetHours(value, Me.LocalOffsetHoursSummer, Me.LocalOffsetHoursWinter).ToShortDateString
+              ret = Global.GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.AddLocalOffsetHours(value, Me.LocalOffsetHoursSummer, Me.LocalOffsetHoursWinter).ToShortDateString
             End If
           End Try
         End If

@@ -931,7 +931,7 @@ Namespace Model.Merge
         ' field id must first be mapped to its user counterpart with
         ' ConvertContactBuildInFiledToUser.
         If TypeOf (Contact) Is Users.User Then
-          Dim builtMegrgeFieldValue As String = DirectCast(New Model.Users.FieldExtractor(Provider, CType(Contact, Users.User), "", True, True).GetSystemFieldValue(ConvertContactBuildInFiledToUser(mergeFieldData.BuiltInField)), String)
+          Dim builtMegrgeFieldValue As String = DirectCast(New GartaNia.Fundamentals.Model.FieldExtractor(Provider, CType(Contact, Users.User), "", True, True).GetSystemFieldValue(ConvertContactBuildInFiledToUser(mergeFieldData.BuiltInField)), String)
           mergeFieldData.SetValue(builtMegrgeFieldValue, MergeValueType.Normal)
         End If
       Else

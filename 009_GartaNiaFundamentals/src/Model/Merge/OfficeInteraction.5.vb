@@ -20,7 +20,7 @@ Namespace Model.Merge
             partiesString = String.Empty
             Dim selectedParts As GartaNiaObjectList(Of Part.Part) = New GartaNiaObjectList(Of Part.Part)
 
-            For Each part In parts
+            For Each part As Model.Part.Part In parts
                 ' A positive FieldToMergeFrom selects parts by field name only, ignoring case. The
                 ' part type filter below is not applied then.
                 If mergeFieldData.FieldToMergeFrom > 0 Then 'FieldToMergeFrom contains the number for the fieldname

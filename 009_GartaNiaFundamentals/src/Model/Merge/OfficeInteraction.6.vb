@@ -276,14 +276,14 @@ Namespace Model.Merge
 
         Private Sub FillCustomMergeFieldDataFromPart(MergeFieldData As MergeFieldData, iCustomData As ICustomData, part As Part.Part)
             Dim field As MetaForms.Field
-            For Each tempField In Me(Provider)
+            For Each tempField In Me.AllFields(Provider)
                 ' Field names are compared trimmed and without regard to case.
                 If tempField.Name.Trim.ToLower = MergeFieldData.PartFieldName.Trim.ToLower Then
                     field = tempField
                     Exit For
                 End If
             Next
-            If field IsNot Nothing AndAlso Me(Provider).Count > 0 Then
+            If field IsNot Nothing AndAlso Me.AllFields(Provider).Count > 0 Then
                 ' The type is read through MergeFieldData.FieldByName, not from the field found
                 ' above.
                 Select Case Model.Merge.MergeFieldData.FieldByName(MergeFieldData.PartFieldName).Type

@@ -195,7 +195,7 @@ Partial Public Class OfficeInteraction
         'We have to distinguish between the domain field name and the document field name
         If mergeFields Is Nothing Then
             Dim mergeFieldListDesinger As New Dictionary(Of String, MergeFieldData)
-            For Each formField As Field In Me(Me.Provider)
+            For Each formField As Field In Me.AllFields(Me.Provider)
                 ' mergeFields is Nothing on the first pass. If the designer has no fields it stays
                 ' Nothing, and the block below is skipped.
                 If mergeFields Is Nothing Then

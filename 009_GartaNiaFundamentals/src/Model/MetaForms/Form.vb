@@ -659,6 +659,13 @@ Namespace Model.MetaForms
             End Set
         End Property
 
+        ''' <summary>
+        ''' The list of a form's next-form criteria; FromXmlString reads the stored list.
+        ''' </summary>
+        Public Class NextFormCriteriaCollection
+            Inherits GartaNiaObjectList(Of NextFormCriteria)
+        End Class
+
         Private _MainFormId As Integer
         ''' <summary>
         ''' Only folder FormType can have main form Id with the exception of Share

@@ -16,7 +16,7 @@ Namespace Model.Nodes
         ''' <summary>
         ''' With this default, ExtendedNodeType gives FileFolder and ToXml writes folderType.
         ''' </summary>
-        Private _FolderType As Model.FileFolder.FolderTypes = FolderTypes.Regular
+        Private _FolderType As Model.FileFolder.FolderTypes = Model.FileFolder.FolderTypes.Regular
 
         Public Property FolderType() As Model.FileFolder.FolderTypes
             Get
@@ -240,11 +240,11 @@ Namespace Model.Nodes
             Get
                 Dim nodeType As NodeType
 
-                If FolderType = FolderTypes.Email Then
+                If FolderType = Model.FileFolder.FolderTypes.Email Then
                     nodeType = NodeType.EmailFolder
-                ElseIf FolderType = FolderTypes.AgendaItem Then
+                ElseIf FolderType = Model.FileFolder.FolderTypes.AgendaItem Then
                     nodeType = NodeType.AgendaFolder
-                ElseIf FolderType = FolderTypes.Media Then
+                ElseIf FolderType = Model.FileFolder.FolderTypes.Media Then
                     nodeType = NodeType.MediaFolder
                 Else
                     nodeType = NodeType.FileFolder
@@ -490,25 +490,25 @@ Namespace Model.Nodes
                 ' Agenda item folders get the same icon whether or not they are a destination.
                 If (Me.IsOutlookDestinationFolder = True) Then
                     If (HasChildDocuments = True) Then
-                        If (Me.FolderType = FolderTypes.Media) Then
+                        If (Me.FolderType = Model.FileFolder.FolderTypes.Media) Then
                             Return Enums.Images.MediaFolder_Destination
                         ElseIf (Me.Type = FileFolderType.DrawingFolder) Then
                             Return Enums.Images.DrawingFolder_Destination
-                        ElseIf (FolderType = FolderTypes.Email) Then
+                        ElseIf (FolderType = Model.FileFolder.FolderTypes.Email) Then
                             Return Enums.Images.EmailFolder_Destination
-                        ElseIf (FolderType = FolderTypes.AgendaItem) Then
+                        ElseIf (FolderType = Model.FileFolder.FolderTypes.AgendaItem) Then
                             Return Enums.Images.Agenda_AgendaItemFolder
                         Else
                             Return Enums.Images.DocumentFolder_Destination
                         End If
                     Else
-                        If (Me.FolderType = FolderTypes.Media) Then
+                        If (Me.FolderType = Model.FileFolder.FolderTypes.Media) Then
                             Return Enums.Images.EmptyMediaFolder_Destination
                         ElseIf (Me.Type = FileFolderType.DrawingFolder) Then
                             Return Enums.Images.EmptyDrawingFolder_Destination
-                        ElseIf (FolderType = FolderTypes.Email) Then
+                        ElseIf (FolderType = Model.FileFolder.FolderTypes.Email) Then
                             Return Enums.Images.EmptyEmailFolder_Destination
-                        ElseIf (FolderType = FolderTypes.AgendaItem) Then
+                        ElseIf (FolderType = Model.FileFolder.FolderTypes.AgendaItem) Then
                             Return Enums.Images.Agenda_EmptyAgendaItemFolder
                         Else
                             Return Enums.Images.EmptyDocumentFolder_Destination
@@ -516,25 +516,25 @@ Namespace Model.Nodes
                     End If
                 Else
                     If (HasChildDocuments = True) Then
-                        If (Me.FolderType = FolderTypes.Media) Then
+                        If (Me.FolderType = Model.FileFolder.FolderTypes.Media) Then
                             Return Enums.Images.MediaFolder
                         ElseIf (Me.Type = FileFolderType.DrawingFolder) Then
                             Return Enums.Images.DrawingFolder
-                        ElseIf (FolderType = FolderTypes.Email) Then
+                        ElseIf (FolderType = Model.FileFolder.FolderTypes.Email) Then
                             Return Enums.Images.EmailFolder
-                        ElseIf (FolderType = FolderTypes.AgendaItem) Then
+                        ElseIf (FolderType = Model.FileFolder.FolderTypes.AgendaItem) Then
                             Return Enums.Images.Agenda_AgendaItemFolder
                         Else
                             Return Enums.Images.DocumentFolder
                         End If
                     Else
-                        If (Me.FolderType = FolderTypes.Media) Then
+                        If (Me.FolderType = Model.FileFolder.FolderTypes.Media) Then
                             Return Enums.Images.EmptyMediaFolder
                         ElseIf (Me.Type = FileFolderType.DrawingFolder) Then
                             Return Enums.Images.EmptyDrawingFolder
-                        ElseIf (FolderType = FolderTypes.Email) Then
+                        ElseIf (FolderType = Model.FileFolder.FolderTypes.Email) Then
                             Return Enums.Images.EmptyEmailFolder
-                        ElseIf (FolderType = FolderTypes.AgendaItem) Then
+                        ElseIf (FolderType = Model.FileFolder.FolderTypes.AgendaItem) Then
                             Return Enums.Images.Agenda_EmptyAgendaItemFolder
                         Else
                             Return Enums.Images.EmptyDocumentFolder

@@ -1126,7 +1126,7 @@ NoColumnView:
                             .MergeActionType = CType(GetInteger(currentElement, "mergeActionType"), ActionType)
                         End If
                         If currentElement.Attributes("type") IsNot Nothing Then
-                            .Type = CType(GetInteger(currentElement, "type"), DocumentType)
+                            .Type = CType(GetInteger(currentElement, "type"), Enums.DocumentType)
                         End If
                         If currentElement.Attributes("status") IsNot Nothing Then
                             .Status = GetInteger(currentElement, "status")
@@ -1177,7 +1177,7 @@ NoColumnView:
                             .PublicAccessStatus = GetInteger(currentElement, "publicAccessStatus")
                         End If
                         If currentElement.Attributes("documentDirection") IsNot Nothing Then
-                            .DocumentDirection = CType(GetInteger(currentElement, "documentDirection"), DocumentDirection)
+                            .DocumentDirection = CType(GetInteger(currentElement, "documentDirection"), Enums.DocumentDirection)
                         End If
                         If currentElement.Attributes("agendaItemId") IsNot Nothing Then
                             .AgendaItemId = GetInteger(currentElement, "agendaItemId")

@@ -680,13 +680,13 @@ Namespace Model.Notification
           End If
 
           If xamlControl.FieldType = BaseFieldType.Double Then
-            GartaNiaObject.AddControlValue(writer, DirectCast(xamlControl, [Double]).BaseFieldAlias.ToLower(), Convert.ToString(DirectCast(xamlControl, [Double]).DefaultValue), extraCustomData)
+            GartaNiaObject.AddControlValue(writer, DirectCast(xamlControl, [Double]).BaseFieldAlias.ToLower(), System.Convert.ToString(DirectCast(xamlControl, [Double]).DefaultValue), extraCustomData)
           ElseIf xamlControl.FieldType = BaseFieldType.Integer Then
-            GartaNiaObject.AddControlValue(writer, DirectCast(xamlControl, [Integer]).BaseFieldAlias.ToLower(), Convert.ToString(DirectCast(xamlControl, [Integer]).DefaultValue), extraCustomData)
+            GartaNiaObject.AddControlValue(writer, DirectCast(xamlControl, [Integer]).BaseFieldAlias.ToLower(), System.Convert.ToString(DirectCast(xamlControl, [Integer]).DefaultValue), extraCustomData)
           ElseIf xamlControl.FieldType = BaseFieldType.MultiLineText Then
-            GartaNiaObject.AddControlValue(writer, DirectCast(xamlControl, MultiLineText).BaseFieldAlias.ToLower(), Convert.ToString(DirectCast(xamlControl, MultiLineText).DefaultValue), extraCustomData)
+            GartaNiaObject.AddControlValue(writer, DirectCast(xamlControl, MultiLineText).BaseFieldAlias.ToLower(), System.Convert.ToString(DirectCast(xamlControl, MultiLineText).DefaultValue), extraCustomData)
           ElseIf xamlControl.FieldType = BaseFieldType.Textbox Then
-            GartaNiaObject.AddControlValue(writer, DirectCast(xamlControl, Textbox).BaseFieldAlias.ToLower(), Convert.ToString(DirectCast(xamlControl, Textbox).DefaultValue), extraCustomData)
+            GartaNiaObject.AddControlValue(writer, DirectCast(xamlControl, Textbox).BaseFieldAlias.ToLower(), System.Convert.ToString(DirectCast(xamlControl, Textbox).DefaultValue), extraCustomData)
           ElseIf xamlControl.FieldType = BaseFieldType.Checkbox Then
             ' A checked default is written as "-1", the Visual Basic integer value of True.
             ' Defaults other than 1 or 0 write no element at all.
@@ -696,7 +696,7 @@ Namespace Model.Notification
               GartaNiaObject.AddControlValue(writer, DirectCast(xamlControl, CheckBox).BaseFieldAlias.ToLower(), "0", extraCustomData)
             End If
           ElseIf xamlControl.FieldType = BaseFieldType.RadioButtonList Then
-            GartaNiaObject.AddControlValue(writer, DirectCast(xamlControl, RadioButtonList).BaseFieldAlias.ToLower(), Convert.ToString(DirectCast(xamlControl, RadioButtonList).DefaultValue), extraCustomData)
+            GartaNiaObject.AddControlValue(writer, DirectCast(xamlControl, RadioButtonList).BaseFieldAlias.ToLower(), System.Convert.ToString(DirectCast(xamlControl, RadioButtonList).DefaultValue), extraCustomData)
           ElseIf xamlControl.FieldType = BaseFieldType.ItemSelector Then
             Dim defaultValues As String = String.Empty
             ' Selected ids are joined with single spaces and the trailing space is trimmed.
@@ -711,10 +711,10 @@ Namespace Model.Notification
           ElseIf xamlControl.FieldType = BaseFieldType.DateTimePicker Then
             Dim dateValue As Date = DateTimePicker.GetDateTime(DirectCast(xamlControl, DateTimePicker).DefaultValueType, DirectCast(xamlControl, DateTimePicker).DefaultValue, Date.FromOADate(3))
             ' The date is stored as an OLE Automation date number, so noon on 1 January 1900 is
-            ' written as "2.5". Convert.ToString formats it with the current culture.
-            GartaNiaObject.AddControlValue(writer, DirectCast(xamlControl, DateTimePicker).BaseFieldAlias.ToLower(), Convert.ToString(dateValue.ToOADate()), extraCustomData)
+            ' written as "2.5". System.Convert.ToString formats it with the current culture.
+            GartaNiaObject.AddControlValue(writer, DirectCast(xamlControl, DateTimePicker).BaseFieldAlias.ToLower(), System.Convert.ToString(dateValue.ToOADate()), extraCustomData)
           ElseIf xamlControl.FieldType = BaseFieldType.ComboBox Then
-            GartaNiaObject.AddControlValue(writer, DirectCast(xamlControl, ComboBox).BaseFieldAlias.ToLower(), Convert.ToString(DirectCast(xamlControl, ComboBox).DefaultValue), extraCustomData)
+            GartaNiaObject.AddControlValue(writer, DirectCast(xamlControl, ComboBox).BaseFieldAlias.ToLower(), System.Convert.ToString(DirectCast(xamlControl, ComboBox).DefaultValue), extraCustomData)
           End If
 
           ' User, part and group fields get only an empty element in the custom data; their

@@ -85,6 +85,18 @@ Namespace Model.Part
       End Set
     End Property
 
+    ''' <summary>
+    ''' The company of this part, as part(lazyLoad): the same value as Company(lazyLoad).
+    ''' </summary>
+    Default Public Property Item(ByVal lazyLoad As Boolean) As Model.AddressBook.Contact
+      Get
+        Return Company(lazyLoad)
+      End Get
+      Set(ByVal value As Model.AddressBook.Contact)
+        Company(lazyLoad) = value
+      End Set
+    End Property
+
     Public Property Company(Optional ByVal lazyLoad As Boolean = True) As Model.AddressBook.Contact
       Get
         ' A Nothing result is not cached, so every later read with lazyLoad set queries again.

@@ -90,6 +90,18 @@ Namespace Model.Part
     ''' without a database call. If the record is not a Person, the field stays Nothing and the next
     ''' lazy read tries the load again.
     ''' </summary>
+    ''' <summary>
+    ''' The person of this part, as part(lazyLoad): the same value as Person(lazyLoad).
+    ''' </summary>
+    Default Public Property Item(ByVal lazyLoad As Boolean) As Model.AddressBook.Person
+      Get
+        Return Person(lazyLoad)
+      End Get
+      Set(ByVal value As Model.AddressBook.Person)
+        Person(lazyLoad) = value
+      End Set
+    End Property
+
     Public Property Person(Optional lazyLoad As Boolean = True) As Model.AddressBook.Person
       Get
         If lazyLoad AndAlso Me._Person Is Nothing Then

@@ -196,7 +196,7 @@ Namespace Model.PerfomanceTest
           Dim versionDB As String = Settings.AllSettings(Setting.SettingEnum.SoftwareVersion).Value(Setting.TypeSetting.UserSetting, False)
           s.AppendLine(String.Format("CheckVersion_Database (setting 8): {0}", versionDB))
 
-          GartaNia.Fundamentals.General.Debug_CheckExistsDebugFileAndTrackToIt(s.ToString(), "DEBUG_1241951.txt")
+          Global.GartaNia.Fundamentals.Model.General.Debug_CheckExistsDebugFileAndTrackToIt(s.ToString(), "DEBUG_1241951.txt")
 
           Return s.ToString()
         End If
@@ -213,7 +213,7 @@ Namespace Model.PerfomanceTest
     ''' </summary>
     Private Shared Sub Debug_ForcibleEraseEnvironmentInfo(ByRef resultCompare As ResultCompare)
       Try
-        If GartaNia.Fundamentals.General.Debug_CheckExistsDebugFile("DEBUG_1241952.txt") Then resultCompare = ResultCompare.FirstLess
+        If Global.GartaNia.Fundamentals.Model.General.Debug_CheckExistsDebugFile("DEBUG_1241952.txt") Then resultCompare = ResultCompare.FirstLess
       Catch ex As Exception
       End Try
     End Sub

@@ -161,7 +161,7 @@ Namespace Model.PerfomanceTest
             Else
                 Try
                     Dim serializer = New System.Xml.Serialization.XmlSerializer(GetType(SystemDisks))
-                    Dim reader = New IO.StringReader(systemDisksString)
+                    Dim reader = New System.IO.StringReader(systemDisksString)
                     ' A DOCTYPE makes reading throw, which lands in the Catch. With no resolver,
                     ' no external resource is fetched.
                     Dim settings = New System.Xml.XmlReaderSettings With {

@@ -113,7 +113,7 @@ Public NotInheritable Class AgendaFunction
 
     Dim functions As New GartaNiaObjectList(Of [Function])
 
-    For Each functionId In functionIds
+    For Each functionId As Enums.Function In functionIds
       functions.Add(New AgendaFunction(provider, functionId))
     Next
 

@@ -381,11 +381,11 @@ Namespace Model.Permission
           currentElement.Name = GetType(AllowableGroupPermission).Name)
 
       If isGroupPermission Then
-        DirectCast(permission, Users.IShowGroupPermissionOnUI).IsLocal = CType(GetInteger(currentElement, "isLocal"), Group.GroupTypes)
+        DirectCast(permission, GartaNia.Fundamentals.Model.Permission.IShowGroupPermissionOnUI).IsLocal = CType(GetInteger(currentElement, "isLocal"), Group.GroupTypes)
       End If
 
       If isGroupPermission Then
-        DirectCast(permission, Users.IShowGroupPermissionOnUI).SynchronizeSource = CType(GetInteger(currentElement, "synchronizeSource"), Enums.SynchronizeSource)
+        DirectCast(permission, GartaNia.Fundamentals.Model.Permission.IShowGroupPermissionOnUI).SynchronizeSource = CType(GetInteger(currentElement, "synchronizeSource"), Enums.SynchronizeSource)
       End If
 
       ' Applies to every subtype, user or group.

@@ -101,8 +101,8 @@ Namespace Model.Preferences
 			Dim preferences = New HiddenClientPreferences(provider)
 			' A missing file, or content that fails to parse, gives a fresh instance with both
 			' switches False. Errors from reading the file itself are not caught.
-			If File.Exists(path) Then
-				Dim xml = File.ReadAllText(path)
+			If System.IO.File.Exists(path) Then
+				Dim xml = System.IO.File.ReadAllText(path)
 				Try
 					preferences = UnPackXml(provider, xml)
 				Catch ex As Exception

@@ -193,7 +193,7 @@ Namespace Model.Providers
       'checks if the offline file exists for this folder
       Public Function IsOfflineExists() As Boolean
 
-         Return File.FileExists(OfflineStoragePath)
+         Return Global.GartaNia.Fundamentals.Functions.File.FileExists(OfflineStoragePath)
 
       End Function
 
@@ -266,11 +266,11 @@ Namespace Model.Providers
          ' The error text from each delete is never checked, so one failed delete does not stop
          ' the related files from being deleted.
          Dim deleteFileError As String = ""
-         File.DeleteFile(OfflineStoragePath, deleteFileError)
+         Global.GartaNia.Fundamentals.Functions.File.DeleteFile(OfflineStoragePath, deleteFileError)
 
          For Each relatedFileToDelete As String In OfflineRelatedStoragePathListToDelete
             deleteFileError = ""
-            File.DeleteFile(relatedFileToDelete, deleteFileError)
+            Global.GartaNia.Fundamentals.Functions.File.DeleteFile(relatedFileToDelete, deleteFileError)
          Next
       End Sub
 
@@ -313,7 +313,7 @@ Namespace Model.Providers
 
          ' Any load or parse error is swallowed, so a corrupt cache file reads the same as a
          ' missing one.
-         If File.FileExists(OfflineStoragePath) Then
+         If Global.GartaNia.Fundamentals.Functions.File.FileExists(OfflineStoragePath) Then
             Try
                Dim doc As New XmlDocument
                doc.Load(OfflineStoragePath)

@@ -27,8 +27,8 @@ Namespace Model.RuntimeMFRule
                         Me._FieldExtractorSystemValues = New FieldExtractor(Me._Provider, Me._RecordId, Me._TableId, Globalization.CultureInfo.CurrentCulture.Name, False, True, Nothing)
                         ' The offsets are set right after construction, before any system values
                         ' are read through GartaNiaFieldsSystemValues.
-                        Me._FieldExtractorSystemValues.LocalOffsetHoursSummer = Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.GetLocalOffsetHoursSummer()
-                        Me._FieldExtractorSystemValues.LocalOffsetHoursWinter = Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.GetLocalOffsetHoursWinter()
+                        Me._FieldExtractorSystemValues.LocalOffsetHoursSummer = Global.GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.GetLocalOffsetHoursSummer()
+                        Me._FieldExtractorSystemValues.LocalOffsetHoursWinter = Global.GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.GetLocalOffsetHoursWinter()
                     Catch ex As Exception
                         ' Any failure is rethrown as a plain Exception carrying the full original
                         ' text. The original type and inner exception are not kept.
@@ -94,7 +94,7 @@ Namespace Model.RuntimeMFRule
         ''' Appends one entry per rule action to metaFieldValuesList, in list order, creating the
         ''' list when it is Nothing. It always returns True; failures arrive as exceptions.
         ''' </summary>
-        Public Function SetMetaFormFields(setMetaFormFieldList As GartaNia.Workflow.ActivitiesV1.DesigneClasses.SetMetaFormFieldList, rule As RuntimeMFRule, ByRef metaFieldValuesList As List(Of SomeTempClasses.MetaFieldValues)) As Boolean
+        Public Function SetMetaFormFields(setMetaFormFieldList As Global.GartaNia.Workflow.ActivitiesV1.DesigneClasses.SetMetaFormFieldList, rule As RuntimeMFRule, ByRef metaFieldValuesList As List(Of SomeTempClasses.MetaFieldValues)) As Boolean
             Try
                 If metaFieldValuesList Is Nothing Then
                     metaFieldValuesList = New List(Of SomeTempClasses.MetaFieldValues)
@@ -148,7 +148,7 @@ Namespace Model.RuntimeMFRule
             metaFieldValues.Mandatory = mandatory
         End Sub
 
-        Private Function SetMetaField(setMetaFormField As GartaNia.Workflow.ActivitiesV1.DesigneClasses.SetMetaFormField) As SomeTempClasses.MetaFieldValues
+        Private Function SetMetaField(setMetaFormField As Global.GartaNia.Workflow.ActivitiesV1.DesigneClasses.SetMetaFormField) As SomeTempClasses.MetaFieldValues
             Dim metaFieldValues As SomeTempClasses.MetaFieldValues = Nothing
             Dim action As SharedControls.ComboItem = Nothing
             ' If either combo fails to parse, Nothing is returned and SetMetaFormFields still adds
@@ -164,7 +164,7 @@ Namespace Model.RuntimeMFRule
                     Select Case CType(action.ValueMember, Enums.ConditionRowActionType)
                         Case Enums.ConditionRowActionType.SetFieldValue
                             metaFieldValues.Action = Enums.ConditionRowActionType.SetFieldValue
-                            Dim metaFieldValueCombiItemObject As Object = Workflow.ActivitiesV1.DesigneClasses.SetMetaFormField.GetValueMemberObject(setMetaFormField, metaFieldComboItem.BaseFieldType)
+                            Dim metaFieldValueCombiItemObject As Object = Global.GartaNia.Workflow.ActivitiesV1.DesigneClasses.SetMetaFormField.GetValueMemberObject(setMetaFormField, metaFieldComboItem.BaseFieldType)
                             ' Nothing means no value was configured, so the field is cleared.
                             ' Values that are neither Nothing nor a ComboItem are ignored for
                             ' SetFieldValue.
@@ -176,7 +176,7 @@ Namespace Model.RuntimeMFRule
                             End If
                         Case Enums.ConditionRowActionType.GetFieldValue
                             metaFieldValues.Action = Enums.ConditionRowActionType.GetFieldValue
-                            Dim metaFieldValueCombiItemObject As Object = Workflow.ActivitiesV1.DesigneClasses.SetMetaFormField.GetValueMemberObject(setMetaFormField, metaFieldComboItem.BaseFieldType)
+                            Dim metaFieldValueCombiItemObject As Object = Global.GartaNia.Workflow.ActivitiesV1.DesigneClasses.SetMetaFormField.GetValueMemberObject(setMetaFormField, metaFieldComboItem.BaseFieldType)
                             If metaFieldValueCombiItemObject Is Nothing Then
                                 metaFieldValues.Clear()
                             ElseIf TypeOf metaFieldValueCombiItemObject Is SharedControls.ComboItem Then
@@ -208,7 +208,7 @@ Namespace Model.RuntimeMFRule
                                 End Select
                             End If
                         Case Enums.ConditionRowActionType.ChangeMandatoryProperty
-                            Dim metaFieldValueCombiItemObject As Object = Workflow.ActivitiesV1.DesigneClasses.SetMetaFormField.GetValueMemberObject(setMetaFormField, metaFieldComboItem.BaseFieldType)
+                            Dim metaFieldValueCombiItemObject As Object = Global.GartaNia.Workflow.ActivitiesV1.DesigneClasses.SetMetaFormField.GetValueMemberObject(setMetaFormField, metaFieldComboItem.BaseFieldType)
                             ' Action is set only when the value is a ComboItem. Otherwise the
                             ' entry keeps its default Action and gets no mandatory change.
                             If TypeOf metaFieldValueCombiItemObject Is SharedControls.ComboItem Then
@@ -217,7 +217,7 @@ Namespace Model.RuntimeMFRule
                                 Me.SetMetaFieldFromComboItem(metaFieldValues, Enums.ConditionRowActionType.ChangeMandatoryProperty, metaFieldComboItem, metaFieldValueCombitem)
                             End If
                         Case Enums.ConditionRowActionType.ChangeVisibleProperty
-                            Dim metaFieldValueCombiItemObject As Object = Workflow.ActivitiesV1.DesigneClasses.SetMetaFormField.GetValueMemberObject(setMetaFormField, metaFieldComboItem.BaseFieldType)
+                            Dim metaFieldValueCombiItemObject As Object = Global.GartaNia.Workflow.ActivitiesV1.DesigneClasses.SetMetaFormField.GetValueMemberObject(setMetaFormField, metaFieldComboItem.BaseFieldType)
                             ' Action is set only when the value is a ComboItem. Otherwise the
                             ' entry keeps its default Action and gets no visibility change.
                             If TypeOf metaFieldValueCombiItemObject Is SharedControls.ComboItem Then
@@ -344,7 +344,7 @@ Namespace Model.RuntimeMFRule
                             End If
 
                         Case Enums.Designer.BaseFieldType.DateAndTime
-                            Dim dateValue As Date = Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.GetDate(CType(valueComboItem.TypeMember, Enums.PredeterminedDate), valueComboItem.ValueMember)
+                            Dim dateValue As Date = Global.GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.GetDate(CType(valueComboItem.TypeMember, Enums.PredeterminedDate), valueComboItem.ValueMember)
                             ' Only the date part is kept, so the stored serial number is always a
                             ' whole number.
                             SetMetaField(metaFieldValues, dateValue.Date)

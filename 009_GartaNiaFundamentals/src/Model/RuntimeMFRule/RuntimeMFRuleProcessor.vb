@@ -39,7 +39,7 @@ Public Class RuntimeMFRuleProcessor
 
         ' The extractor gets the document and its parts. The file slot is left Nothing.
         Dim FieldExtractor As New FieldExtractor(provider, document, Nothing, document.PartList, False, Nothing)
-        Res.ConditionEvaluator = Explorers.ConditionEvaluator.Create(provider, document, GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.GetLocalOffsetHoursSummer, GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.GetLocalOffsetHoursWinter, FieldExtractor, RuntimeMFRule.GetDocumentAvailabelSystemFieldList, RuntimeMFRule.GetAvailabelBaseFieldTypeList, Nothing)
+        Res.ConditionEvaluator = Explorers.ConditionEvaluator.Create(provider, document, Global.GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.GetLocalOffsetHoursSummer, Global.GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.GetLocalOffsetHoursWinter, FieldExtractor, RuntimeMFRule.GetDocumentAvailabelSystemFieldList, RuntimeMFRule.GetAvailabelBaseFieldTypeList, Nothing)
         ' Field names are joined with ";", so {"Amount","Status"} becomes "Amount;Status". The
         ' fields loaded here are also the ones handed to each action processor.
         Res.ConditionEvaluator.Fields = Field.LoadByNameList(provider, String.Join(";", fieldList.ToArray), Nothing)
@@ -51,7 +51,7 @@ Public Class RuntimeMFRuleProcessor
 
         ' The extractor gets the file and its parts. The document slot is left Nothing.
         Dim FieldExtractor As New FieldExtractor(provider, Nothing, [file], [file].PartList, False, Nothing)
-        Res.ConditionEvaluator = Explorers.ConditionEvaluator.Create(provider, [file], GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.GetLocalOffsetHoursSummer, GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.GetLocalOffsetHoursWinter, FieldExtractor, RuntimeMFRule.GetProjectAvailabelSystemFieldList, RuntimeMFRule.GetAvailabelBaseFieldTypeList, Nothing)
+        Res.ConditionEvaluator = Explorers.ConditionEvaluator.Create(provider, [file], Global.GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.GetLocalOffsetHoursSummer, Global.GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.GetLocalOffsetHoursWinter, FieldExtractor, RuntimeMFRule.GetProjectAvailabelSystemFieldList, RuntimeMFRule.GetAvailabelBaseFieldTypeList, Nothing)
         Res.ConditionEvaluator.Fields = Field.LoadByNameList(provider, String.Join(";", fieldList.ToArray), Nothing)
         Return Res
     End Function
@@ -59,7 +59,7 @@ Public Class RuntimeMFRuleProcessor
         Dim Res As New RuntimeMFRuleProcessor(provider) With {.Contact = contact, .Rules = rules}
 
         Dim FieldExtractor As New FieldExtractor(provider, contact, False, Nothing)
-        Res.ConditionEvaluator = Explorers.ConditionEvaluator.Create(provider, contact, GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.GetLocalOffsetHoursSummer, GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.GetLocalOffsetHoursWinter, FieldExtractor, RuntimeMFRule.GetCompanyAvailabelSystemFieldList, RuntimeMFRule.GetAvailabelBaseFieldTypeList, Nothing)
+        Res.ConditionEvaluator = Explorers.ConditionEvaluator.Create(provider, contact, Global.GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.GetLocalOffsetHoursSummer, Global.GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.GetLocalOffsetHoursWinter, FieldExtractor, RuntimeMFRule.GetCompanyAvailabelSystemFieldList, RuntimeMFRule.GetAvailabelBaseFieldTypeList, Nothing)
         ' The same ";" joined lookup is used for all three object kinds.
         Res.ConditionEvaluator.Fields = Field.LoadByNameList(provider, String.Join(";", fieldList.ToArray), Nothing)
         Return Res
@@ -157,7 +157,7 @@ Public Class RuntimeMFRuleProcessor
                     ' object's table and record.
                     RuntimeMFRuleActionProcessor = New RuntimeMFRuleActionProcessor(Me.Provider, TableId, RecordId, ConditionEvaluator.Fields)
 
-                    Dim SetMetaFormFieldList As GartaNia.Workflow.ActivitiesV1.DesigneClasses.SetMetaFormFieldList = GartaNia.Workflow.ActivitiesV1.DesigneClasses.SetMetaFormFieldList.FromXMLString(Rule.Action)
+                    Dim SetMetaFormFieldList As Global.GartaNia.Workflow.ActivitiesV1.DesigneClasses.SetMetaFormFieldList = Global.GartaNia.Workflow.ActivitiesV1.DesigneClasses.SetMetaFormFieldList.FromXMLString(Rule.Action)
                     ' An action that parses to Nothing or to an empty list adds no entry for the
                     ' rule.
                     If SetMetaFormFieldList IsNot Nothing AndAlso SetMetaFormFieldList.Count > 0 Then

@@ -428,7 +428,7 @@ Namespace Model.SearchFilter
 							Dim iVal As Integer
 							Dim iValue As Model.MetaForms.Value = Nothing
 
-							If Integer.TryParse(Convert.ToString(FieldDictionary(fld)), Globalization.NumberStyles.Integer, CultureInfo.InvariantCulture, iVal) Then
+							If Integer.TryParse(System.Convert.ToString(FieldDictionary(fld)), Globalization.NumberStyles.Integer, CultureInfo.InvariantCulture, iVal) Then
 								iValue = fld.GetValueById(iVal)
 							End If
 
@@ -455,7 +455,7 @@ Namespace Model.SearchFilter
 							Dim iVal As Integer
 							Dim iValue As Model.MetaForms.Value = Nothing
 
-							If Integer.TryParse(Convert.ToString(FieldDictionary(fld)), Globalization.NumberStyles.Integer, CultureInfo.InvariantCulture, iVal) Then
+							If Integer.TryParse(System.Convert.ToString(FieldDictionary(fld)), Globalization.NumberStyles.Integer, CultureInfo.InvariantCulture, iVal) Then
 								iValue = fld.GetValueById(iVal)
 							End If
 

@@ -523,7 +523,7 @@ Public Class Envelope
 
   Public ReadOnly Property SigningOrderString() As String
     Get
-      Return EnumValueToString(Me.SigningOrder)
+      Return GartaNia.Fundamentals.EnumValueToLabel.EnumValueToString(Me.SigningOrder)
     End Get
   End Property
   '=========================================================
@@ -765,12 +765,12 @@ Public Class Envelope
     Dim envelopeStatus As String
     Dim envelopeSubStatus As String = String.Empty
 
-    envelopeStatus = EnumValueToString(Me.Status)
+    envelopeStatus = GartaNia.Fundamentals.EnumValueToLabel.EnumValueToString(Me.Status)
     Select Case Me.SubStatus
       Case SigningEnums.EnvelopeSubStatus.Unknown
         envelopeSubStatus = String.Empty
       Case Else
-        envelopeSubStatus = EnumValueToString(Me.SubStatus)
+        envelopeSubStatus = GartaNia.Fundamentals.EnumValueToLabel.EnumValueToString(Me.SubStatus)
     End Select
 
     Dim combinedString As String = String.Empty
@@ -793,7 +793,7 @@ Public Class Envelope
       Dim envelopeStatus As String
       Dim creatorName As String
 
-      envelopeStatus = EnumValueToString(Me.Status)
+      envelopeStatus = GartaNia.Fundamentals.EnumValueToLabel.EnumValueToString(Me.Status)
       creatorName = Me.CreatedByName
 
       If String.IsNullOrEmpty(envelopeStatus) Then envelopeStatus = String.Empty
@@ -905,7 +905,7 @@ Public Class Envelope
 
   Public ReadOnly Property SubStatusString() As String
     Get
-      Return EnumValueToString(Me.SubStatus)
+      Return GartaNia.Fundamentals.EnumValueToLabel.EnumValueToString(Me.SubStatus)
     End Get
   End Property
   '=========================================================

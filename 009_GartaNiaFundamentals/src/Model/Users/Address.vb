@@ -326,7 +326,7 @@ Public Class Address
         ' This finds the first child element named "addressType". When it is absent, the type
         ' stays unloaded and is fetched later from AddressTypeId on first read.
         If currentElement("addressType") IsNot Nothing Then
-            ret._AddressType = AddressType.FromXml(provider, currentElement, "addressType")
+            ret._AddressType = GartaNia.Fundamentals.Model.AddressBook.AddressType.FromXml(provider, currentElement, "addressType")
         End If
 
         Return ret
@@ -367,7 +367,7 @@ Public Class Address
                             End If
 
                             If addressElement("addressType") IsNot Nothing Then
-                                ret._AddressType = AddressType.FromXml(provider, addressElement, "addressType")
+                                ret._AddressType = GartaNia.Fundamentals.Model.AddressBook.AddressType.FromXml(provider, addressElement, "addressType")
                             End If
 
                             Return ret

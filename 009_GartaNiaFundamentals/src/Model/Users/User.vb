@@ -158,6 +158,20 @@ Namespace Model.Users
             End Get
         End Property
 
+        ''' <summary>
+        ''' The user's image folder (the Images folder of the program's folder in the home
+        ''' directory) with a separator at its end, so that a relative image path can be appended
+        ''' to it. Empty when the user has no home directory.
+        ''' </summary>
+        Public ReadOnly Property HomeImageDirectory As String
+            Get
+                Dim folder As String = Functions.IO.Path.GartaNiaImages(RealHomeDirectory)
+                If String.IsNullOrEmpty(folder) Then Return String.Empty
+                If Not folder.EndsWith(System.IO.Path.DirectorySeparatorChar) Then folder &= System.IO.Path.DirectorySeparatorChar
+                Return folder
+            End Get
+        End Property
+
         Public Overrides ReadOnly Property IsNewObject As Boolean
             Get
                 Return UserId <= 0

@@ -213,7 +213,7 @@ Namespace Model.Web
             xmlPackageElement.Attributes.Append(xmlCreatedDateAttribute)
 
             Dim xmlWebDesignVersionAttribute As System.Xml.XmlAttribute = xmlDoc.CreateAttribute("gartaNiaVersion")
-            xmlWebDesignVersionAttribute.Value = GartaNia.Fundamentals.General.GetApplicationVersion
+            xmlWebDesignVersionAttribute.Value = Global.GartaNia.Fundamentals.Model.General.GetApplicationVersion
             xmlPackageElement.Attributes.Append(xmlWebDesignVersionAttribute)
 
             Dim xmlVersionAttribute As System.Xml.XmlAttribute = xmlDoc.CreateAttribute("version")

@@ -849,7 +849,7 @@ Namespace Model.Web
         ''' <summary>
         ''' Returns the virtual path of the page's CSS file, generating and storing the file when
         ''' none is found. CssPath and CssPathDraft hold a WebFile id as a decimal string; a
-        ''' non-numeric value makes Convert.ToInt32 throw. When the stored id loads no file, a new
+        ''' non-numeric value makes System.Convert.ToInt32 throw. When the stored id loads no file, a new
         ''' file is generated and its id replaces the stored one.
         ''' </summary>
         Public Function GetCssPath(appRoot As String, relativePath As String, Optional published As Boolean = True) As String
@@ -1352,7 +1352,7 @@ Namespace Model.Web
             Dim red As Integer = htmlColor.R
             Dim green As Integer = htmlColor.G
             Dim blue As Integer = htmlColor.B
-            ' Convert.ToInt32 rounds to the nearest integer, and halves go to the even number.
+            ' System.Convert.ToInt32 rounds to the nearest integer, and halves go to the even number.
             Return System.Convert.ToInt32(0.3 * red + 0.6 * green + 0.1 * blue)
         End Function
 

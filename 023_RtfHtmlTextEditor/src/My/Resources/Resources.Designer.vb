@@ -45,30 +45,13 @@ Namespace My.Resources
                 resourceCulture = value
             End Set
         End Property
-
-        ''' <summary>
-        ''' The pictures of this part came without their .resx: a resource that is absent gives a blank
-        ''' placeholder of the size its name tells (32x32, else 16x16).
-        ''' </summary>
-        Private Function GetPicture(ByVal name As String) As Object
-            Dim obj As Object = Nothing
-            Try
-                obj = ResourceManager.GetObject(name, resourceCulture)
-            Catch ex As Global.System.Resources.MissingManifestResourceException
-            End Try
-            If obj Is Nothing Then
-                Dim side As Integer = If(name.EndsWith("32x32"), 32, 16)
-                obj = New Global.System.Drawing.Bitmap(side, side)
-            End If
-            Return obj
-        End Function
         
         '''<summary>
         '''  Sucht eine lokalisierte Ressource vom Typ System.Drawing.Bitmap.
         '''</summary>
         Friend ReadOnly Property Cancel_16x16() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = GetPicture("Cancel_16x16")
+                Dim obj As Object = ResourceManager.GetObject("Cancel_16x16", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
@@ -78,7 +61,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property ColorPicker_Brush_16x16() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = GetPicture("ColorPicker_Brush_16x16")
+                Dim obj As Object = ResourceManager.GetObject("ColorPicker_Brush_16x16", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
@@ -88,7 +71,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property ColorPicker_Text_16x16() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = GetPicture("ColorPicker_Text_16x16")
+                Dim obj As Object = ResourceManager.GetObject("ColorPicker_Text_16x16", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
@@ -98,7 +81,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property Copy_16x16() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = GetPicture("Copy_16x16")
+                Dim obj As Object = ResourceManager.GetObject("Copy_16x16", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
@@ -108,7 +91,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property Cut_16x16() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = GetPicture("Cut_16x16")
+                Dim obj As Object = ResourceManager.GetObject("Cut_16x16", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
@@ -118,7 +101,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property Font_Bold_16x16() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = GetPicture("Font_Bold_16x16")
+                Dim obj As Object = ResourceManager.GetObject("Font_Bold_16x16", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
@@ -128,7 +111,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property Font_Italic_16x16() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = GetPicture("Font_Italic_16x16")
+                Dim obj As Object = ResourceManager.GetObject("Font_Italic_16x16", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
@@ -138,7 +121,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property Font_Strike_16x16() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = GetPicture("Font_Strike_16x16")
+                Dim obj As Object = ResourceManager.GetObject("Font_Strike_16x16", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
@@ -148,7 +131,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property Font_Underline_16x16() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = GetPicture("Font_Underline_16x16")
+                Dim obj As Object = ResourceManager.GetObject("Font_Underline_16x16", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
@@ -158,7 +141,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property FontAligne_Center_16x16() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = GetPicture("FontAligne_Center_16x16")
+                Dim obj As Object = ResourceManager.GetObject("FontAligne_Center_16x16", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
@@ -168,7 +151,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property FontAligne_Left_16x16() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = GetPicture("FontAligne_Left_16x16")
+                Dim obj As Object = ResourceManager.GetObject("FontAligne_Left_16x16", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
@@ -178,7 +161,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property FontAligne_Right_16x16() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = GetPicture("FontAligne_Right_16x16")
+                Dim obj As Object = ResourceManager.GetObject("FontAligne_Right_16x16", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
@@ -188,7 +171,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property Paste_16x16() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = GetPicture("Paste_16x16")
+                Dim obj As Object = ResourceManager.GetObject("Paste_16x16", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property
@@ -198,7 +181,7 @@ Namespace My.Resources
         '''</summary>
         Friend ReadOnly Property Save_16x16() As System.Drawing.Bitmap
             Get
-                Dim obj As Object = GetPicture("Save_16x16")
+                Dim obj As Object = ResourceManager.GetObject("Save_16x16", resourceCulture)
                 Return CType(obj,System.Drawing.Bitmap)
             End Get
         End Property

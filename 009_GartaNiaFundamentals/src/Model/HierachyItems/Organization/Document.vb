@@ -310,7 +310,7 @@ Namespace Model.HierachyItems.Organization
 
         Public Property CanEdit As Boolean
         Public Property CanDelete As Boolean
-        Public Property DocumentType As DocumentType
+        Public Property DocumentType As Enums.DocumentType
 
         Public ReadOnly Property IsLetterMergeDocument As Boolean
             Get
@@ -576,7 +576,7 @@ Namespace Model.HierachyItems.Organization
         End Property
 
         Public Property AgendaItemNumber As String
-        Public Property DocumentDirection As DocumentDirection = Enums.DocumentDirection.None
+        Public Property DocumentDirection As Enums.DocumentDirection = Enums.DocumentDirection.None
 
         Public ReadOnly Property DocumentDirectionToString As String
             Get
@@ -783,7 +783,7 @@ Namespace Model.HierachyItems.Organization
             If currentElement.Attributes("checkOutDate") IsNot Nothing Then Me.CheckOutDate = SerializableObject.GetDate(currentElement, "checkOutDate")
 
             If currentElement.Attributes("documentType") IsNot Nothing Then
-                Me.DocumentType = CType(SerializableObject.GetInteger(currentElement, "documentType"), DocumentType)
+                Me.DocumentType = CType(SerializableObject.GetInteger(currentElement, "documentType"), Enums.DocumentType)
             End If
 
             If currentElement.Attributes("isLetterMergeSourceShortcut") IsNot Nothing Then
@@ -909,7 +909,7 @@ Namespace Model.HierachyItems.Organization
                     currentElement, "latestActiveVersion_Description")
             End If
 
-            If currentElement.Attributes("documentDirection") IsNot Nothing Then Me.DocumentDirection = CType(SerializableObject.GetInteger(currentElement, "documentDirection"), DocumentDirection)
+            If currentElement.Attributes("documentDirection") IsNot Nothing Then Me.DocumentDirection = CType(SerializableObject.GetInteger(currentElement, "documentDirection"), Enums.DocumentDirection)
             If currentElement.Attributes("isWriteProtected") IsNot Nothing Then
                 Me.IsWriteProtected = SerializableObject.GetBoolean(currentElement, "isWriteProtected")
             End If

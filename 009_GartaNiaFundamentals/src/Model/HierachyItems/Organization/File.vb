@@ -5,7 +5,7 @@ Imports GartaNia.Fundamentals.Model.Users
 
 Namespace Model.HierachyItems.Organization
 
-    Public Class File
+    Partial Public Class File
         Inherits OrganizationItem
         Implements IObjectWithPermissions
         Implements IObjectWithOffline

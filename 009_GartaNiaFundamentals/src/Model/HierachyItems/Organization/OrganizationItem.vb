@@ -433,8 +433,8 @@ Namespace Model.HierachyItems.Organization
       Dim pc As Provider = Nothing
       ' A WebService provider is cloned so the load runs on its own instance, which is disposed
       ' once the call returns.
-      If TypeOf provider Is WebService.Provider Then
-        pc = CType(provider, WebService.Provider).Clone()
+      If TypeOf provider Is GartaNia.Fundamentals.Model.Providers.WebService.Provider Then
+        pc = CType(provider, GartaNia.Fundamentals.Model.Providers.WebService.Provider).Clone()
       Else
         pc = provider
       End If
@@ -564,11 +564,11 @@ Namespace Model.HierachyItems.Organization
       End If
       Dim entity As OrganizationItem = provider.OrganizationHierachy.LoadById(Id, type, localOffsetHoursSummer, localOffsetHoursWinter, explorerViewId, dateFormat, timeFormat, cultureName, isAgendaItem)
       ' Put thumbnail into home directory
-      If entity IsNot Nothing AndAlso TypeOf provider Is WebService.Provider AndAlso provider.LoggedUserUsed Then
+      If entity IsNot Nothing AndAlso TypeOf provider Is GartaNia.Fundamentals.Model.Providers.WebService.Provider AndAlso provider.LoggedUserUsed Then
         ' Only a Document has its thumbnail and preview written. Both files are saved before the
         ' content properties are cleared, so the returned item no longer holds the bytes and
         ' callers must read the files from the home image directory.
-        If TypeOf entity Is GartaNia.Fundamentals.Model.HierachyItems.Document Then
+        If TypeOf entity Is GartaNia.Fundamentals.Model.HierachyItems.Organization.Document Then
           Dim _doc As Document = CType(entity, Document)
           ' Plain concatenation adds no separator, so either HomeImageDirectory ends with one or
           ' PathToThumbnail starts with one. The same holds for PathToPreview.
@@ -634,10 +634,10 @@ Namespace Model.HierachyItems.Organization
 
       ' Files are written only for a web service provider with a logged user and a non-empty
       ' result. The Nothing check comes before Count, so a Nothing result is returned as it is.
-      If TypeOf provider Is WebService.Provider AndAlso provider.LoggedUserUsed AndAlso result IsNot Nothing AndAlso result.Count > 0 Then
+      If TypeOf provider Is GartaNia.Fundamentals.Model.Providers.WebService.Provider AndAlso provider.LoggedUserUsed AndAlso result IsNot Nothing AndAlso result.Count > 0 Then
         Dim Path As String
         For Each item As HierarchyItem In result
-          If TypeOf item Is GartaNia.Fundamentals.Model.HierachyItems.Document Then
+          If TypeOf item Is GartaNia.Fundamentals.Model.HierachyItems.Organization.Document Then
             Dim _doc As Document = CType(item, Document)
             Path = provider.CurrentUser.HomeImageDirectory & _doc.PathToThumbnail
             GartaNia.Fundamentals.Functions.File.SaveFile(_doc.ThumbnailFileContent, Path)
@@ -673,11 +673,11 @@ Namespace Model.HierachyItems.Organization
 
       ' Same rule as LoadFavouriteTemplates: files are written only for a web service provider
       ' with a logged user and a non-empty result.
-      If TypeOf provider Is WebService.Provider AndAlso provider.LoggedUserUsed AndAlso result IsNot Nothing AndAlso result.Count > 0 Then
+      If TypeOf provider Is GartaNia.Fundamentals.Model.Providers.WebService.Provider AndAlso provider.LoggedUserUsed AndAlso result IsNot Nothing AndAlso result.Count > 0 Then
         Dim Path As String
 
         For Each item As HierarchyItem In result
-          If TypeOf item Is GartaNia.Fundamentals.Model.HierachyItems.Document Then
+          If TypeOf item Is GartaNia.Fundamentals.Model.HierachyItems.Organization.Document Then
             Dim _doc As Document = CType(item, Document)
             Path = provider.CurrentUser.HomeImageDirectory & _doc.PathToThumbnail
             GartaNia.Fundamentals.Functions.File.SaveFile(_doc.ThumbnailFileContent, Path)
@@ -844,23 +844,23 @@ Namespace Model.HierachyItems.Organization
           curFile.ToXml(newElement)
         End If
 
-        Dim curDocument As GartaNia.Fundamentals.Model.HierachyItems.Document = TryCast(Me, GartaNia.Fundamentals.Model.HierachyItems.Document)
+        Dim curDocument As GartaNia.Fundamentals.Model.HierachyItems.Organization.Document = TryCast(Me, GartaNia.Fundamentals.Model.HierachyItems.Organization.Document)
         If curDocument IsNot Nothing Then
           curDocument.ToXml(newElement)
         End If
 
-        Dim curEmailGroup As GartaNia.Fundamentals.Model.HierachyItems.EmailGroup = TryCast(Me, GartaNia.Fundamentals.Model.HierachyItems.EmailGroup)
+        Dim curEmailGroup As GartaNia.Fundamentals.Model.HierachyItems.Organization.EmailGroup = TryCast(Me, GartaNia.Fundamentals.Model.HierachyItems.Organization.EmailGroup)
         If curEmailGroup IsNot Nothing Then
           curEmailGroup.ToXml(newElement)
         End If
 
-        Dim curConversationEmails As GartaNia.Fundamentals.Model.HierachyItems.EmailConversationGroup = TryCast(Me, GartaNia.Fundamentals.Model.HierachyItems.EmailConversationGroup)
+        Dim curConversationEmails As GartaNia.Fundamentals.Model.HierachyItems.Organization.EmailConversationGroup = TryCast(Me, GartaNia.Fundamentals.Model.HierachyItems.Organization.EmailConversationGroup)
         If curConversationEmails IsNot Nothing Then
           SetAttribute(newElement, "description", curConversationEmails.Description)
           curConversationEmails.ToXml(newElement)
         End If
 
-        Dim ou As GartaNia.Fundamentals.Model.HierachyItems.OrganizationalUnit = TryCast(Me, GartaNia.Fundamentals.Model.HierachyItems.OrganizationalUnit)
+        Dim ou As GartaNia.Fundamentals.Model.HierachyItems.Organization.OrganizationalUnit = TryCast(Me, GartaNia.Fundamentals.Model.HierachyItems.Organization.OrganizationalUnit)
         If ou IsNot Nothing Then
           If Not String.IsNullOrEmpty(ou.Description) Then
             SetAttribute(newElement, "description", ou.Description)
@@ -868,7 +868,7 @@ Namespace Model.HierachyItems.Organization
           SetAttribute(newElement, "sorting", ou.Sorting)
         End If
 
-        Dim ouf As GartaNia.Fundamentals.Model.HierachyItems.OrganizationalUnitFolder = TryCast(Me, GartaNia.Fundamentals.Model.HierachyItems.OrganizationalUnitFolder)
+        Dim ouf As GartaNia.Fundamentals.Model.HierachyItems.Organization.OrganizationalUnitFolder = TryCast(Me, GartaNia.Fundamentals.Model.HierachyItems.Organization.OrganizationalUnitFolder)
         If ouf IsNot Nothing Then
           SetAttribute(newElement, "ouId", ouf.OUId)
           If Not String.IsNullOrEmpty(ouf.Description) Then
@@ -876,12 +876,12 @@ Namespace Model.HierachyItems.Organization
           End If
         End If
 
-        Dim ff As GartaNia.Fundamentals.Model.HierachyItems.FileFolder = TryCast(Me, GartaNia.Fundamentals.Model.HierachyItems.FileFolder)
+        Dim ff As GartaNia.Fundamentals.Model.HierachyItems.Organization.FileFolder = TryCast(Me, GartaNia.Fundamentals.Model.HierachyItems.Organization.FileFolder)
         If ff IsNot Nothing Then
           ff.ToXml(newElement)
         End If
 
-        Dim fm As GartaNia.Fundamentals.Model.HierachyItems.FormFolder = TryCast(Me, GartaNia.Fundamentals.Model.HierachyItems.FormFolder)
+        Dim fm As GartaNia.Fundamentals.Model.HierachyItems.Organization.FormFolder = TryCast(Me, GartaNia.Fundamentals.Model.HierachyItems.Organization.FormFolder)
         If fm IsNot Nothing Then
           SetAttribute(newElement, "fileId", fm.FileId)
           SetAttribute(newElement, "description", fm.Description)
@@ -889,19 +889,19 @@ Namespace Model.HierachyItems.Organization
           SetAttribute(newElement, "parentFileIsLocked", fm.ParentFileIsLocked)
         End If
 
-        Dim fd As GartaNia.Fundamentals.Model.HierachyItems.FormData = TryCast(Me, GartaNia.Fundamentals.Model.HierachyItems.FormData)
+        Dim fd As GartaNia.Fundamentals.Model.HierachyItems.Organization.FormData = TryCast(Me, GartaNia.Fundamentals.Model.HierachyItems.Organization.FormData)
         If fd IsNot Nothing Then
           SetAttribute(newElement, "customData", fd.CustomData)
           SetAttribute(newElement, "fileId", fd.FileId)
           SetAttribute(newElement, "formName", fd.FormName)
         End If
 
-        Dim favFolder As FavouriteFolder = TryCast(Me, GartaNia.Fundamentals.Model.HierachyItems.FavouriteFolder)
+        Dim favFolder As FavouriteFolder = TryCast(Me, GartaNia.Fundamentals.Model.HierachyItems.Organization.FavouriteFolder)
         If favFolder IsNot Nothing Then
           SetAttribute(newElement, "tableId", favFolder.TableId)
         End If
 
-        Dim contactFolder As GartaNia.Fundamentals.Model.HierachyItems.Contact = TryCast(Me, GartaNia.Fundamentals.Model.HierachyItems.Contact)
+        Dim contactFolder As GartaNia.Fundamentals.Model.HierachyItems.Organization.Contact = TryCast(Me, GartaNia.Fundamentals.Model.HierachyItems.Organization.Contact)
         If contactFolder IsNot Nothing Then
           SetAttribute(newElement, "synchronizeSource", contactFolder.SynchronizeSource)
           SetAttribute(newElement, "synchronizeIdentifier", contactFolder.SynchronizeIdentifier)
@@ -981,14 +981,14 @@ Namespace Model.HierachyItems.Organization
           newObject = New File(provider)
         Case GetType(FileFolder).Name
           newObject = New FileFolder(provider)
-        Case GetType(GartaNia.Fundamentals.Model.HierachyItems.OrganizationalUnit).Name
-          newObject = New GartaNia.Fundamentals.Model.HierachyItems.OrganizationalUnit(provider)
-        Case GetType(GartaNia.Fundamentals.Model.HierachyItems.OrganizationalUnitFolder).Name
-          newObject = New GartaNia.Fundamentals.Model.HierachyItems.OrganizationalUnitFolder(provider)
-        Case GetType(GartaNia.Fundamentals.Model.HierachyItems.Document).Name
-          newObject = New GartaNia.Fundamentals.Model.HierachyItems.Document(provider)
-        Case GetType(GartaNia.Fundamentals.Model.HierachyItems.EmailGroup).Name
-          newObject = New GartaNia.Fundamentals.Model.HierachyItems.EmailGroup(provider)
+        Case GetType(GartaNia.Fundamentals.Model.HierachyItems.Organization.OrganizationalUnit).Name
+          newObject = New GartaNia.Fundamentals.Model.HierachyItems.Organization.OrganizationalUnit(provider)
+        Case GetType(GartaNia.Fundamentals.Model.HierachyItems.Organization.OrganizationalUnitFolder).Name
+          newObject = New GartaNia.Fundamentals.Model.HierachyItems.Organization.OrganizationalUnitFolder(provider)
+        Case GetType(GartaNia.Fundamentals.Model.HierachyItems.Organization.Document).Name
+          newObject = New GartaNia.Fundamentals.Model.HierachyItems.Organization.Document(provider)
+        Case GetType(GartaNia.Fundamentals.Model.HierachyItems.Organization.EmailGroup).Name
+          newObject = New GartaNia.Fundamentals.Model.HierachyItems.Organization.EmailGroup(provider)
         Case GetType(GartaNia.Fundamentals.Model.HierachyItems.Taxonomy.Folder).Name
           newObject = New GartaNia.Fundamentals.Model.HierachyItems.Taxonomy.Folder(provider)
         Case GetType(GartaNia.Fundamentals.Model.HierachyItems.Taxonomy.Topic).Name
@@ -999,14 +999,14 @@ Namespace Model.HierachyItems.Organization
           newObject = New FormData(provider)
         Case GetType(FavouriteFolder).Name
           newObject = New FavouriteFolder(provider)
-        Case GetType(GartaNia.Fundamentals.Model.HierachyItems.Contact).Name
-          newObject = New GartaNia.Fundamentals.Model.HierachyItems.Contact(provider)
-        Case GetType(GartaNia.Fundamentals.Model.HierachyItems.SavedSearch).Name
-          newObject = New GartaNia.Fundamentals.Model.HierachyItems.SavedSearch(provider)
-        Case GetType(GartaNia.Fundamentals.Model.HierachyItems.EmailConversationGroup).Name
-          newObject = New GartaNia.Fundamentals.Model.HierachyItems.EmailConversationGroup(provider)
-        Case GetType(GartaNia.Fundamentals.Model.HierachyItems.TemplateFolder).Name
-          newObject = New GartaNia.Fundamentals.Model.HierachyItems.TemplateFolder(provider)
+        Case GetType(GartaNia.Fundamentals.Model.HierachyItems.Organization.Contact).Name
+          newObject = New GartaNia.Fundamentals.Model.HierachyItems.Organization.Contact(provider)
+        Case GetType(GartaNia.Fundamentals.Model.HierachyItems.Organization.SavedSearch).Name
+          newObject = New GartaNia.Fundamentals.Model.HierachyItems.Organization.SavedSearch(provider)
+        Case GetType(GartaNia.Fundamentals.Model.HierachyItems.Organization.EmailConversationGroup).Name
+          newObject = New GartaNia.Fundamentals.Model.HierachyItems.Organization.EmailConversationGroup(provider)
+        Case GetType(GartaNia.Fundamentals.Model.HierachyItems.Organization.TemplateFolder).Name
+          newObject = New GartaNia.Fundamentals.Model.HierachyItems.Organization.TemplateFolder(provider)
         Case Else
           Throw New ArgumentException(String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", GetType(HierarchyItem).Name, currentElement.Name))
       End Select
@@ -1107,12 +1107,12 @@ Namespace Model.HierachyItems.Organization
           curFile.FromXml(currentElement)
         End If
 
-        Dim curDocument As GartaNia.Fundamentals.Model.HierachyItems.Document = TryCast(newObject, GartaNia.Fundamentals.Model.HierachyItems.Document)
+        Dim curDocument As GartaNia.Fundamentals.Model.HierachyItems.Organization.Document = TryCast(newObject, GartaNia.Fundamentals.Model.HierachyItems.Organization.Document)
         If curDocument IsNot Nothing Then
           curDocument.FromXml(currentElement)
         End If
 
-        Dim ou As GartaNia.Fundamentals.Model.HierachyItems.OrganizationalUnit = TryCast(newObject, GartaNia.Fundamentals.Model.HierachyItems.OrganizationalUnit)
+        Dim ou As GartaNia.Fundamentals.Model.HierachyItems.Organization.OrganizationalUnit = TryCast(newObject, GartaNia.Fundamentals.Model.HierachyItems.Organization.OrganizationalUnit)
         If ou IsNot Nothing Then
           If currentElement.HasAttribute("description") Then
             ou.Description = GetString(currentElement, "description")
@@ -1121,7 +1121,7 @@ Namespace Model.HierachyItems.Organization
           ou.Sorting = GetInteger(currentElement, "sorting")
         End If
 
-        Dim ouf As GartaNia.Fundamentals.Model.HierachyItems.OrganizationalUnitFolder = TryCast(newObject, GartaNia.Fundamentals.Model.HierachyItems.OrganizationalUnitFolder)
+        Dim ouf As GartaNia.Fundamentals.Model.HierachyItems.Organization.OrganizationalUnitFolder = TryCast(newObject, GartaNia.Fundamentals.Model.HierachyItems.Organization.OrganizationalUnitFolder)
         If ouf IsNot Nothing Then
           ouf.OUId = GetInteger(currentElement, "ouId")
           If currentElement.HasAttribute("description") Then
@@ -1129,12 +1129,12 @@ Namespace Model.HierachyItems.Organization
           End If
         End If
 
-        Dim ff As GartaNia.Fundamentals.Model.HierachyItems.FileFolder = TryCast(newObject, GartaNia.Fundamentals.Model.HierachyItems.FileFolder)
+        Dim ff As GartaNia.Fundamentals.Model.HierachyItems.Organization.FileFolder = TryCast(newObject, GartaNia.Fundamentals.Model.HierachyItems.Organization.FileFolder)
         If ff IsNot Nothing Then
           ff.FromXml(currentElement)
         End If
 
-        Dim fm As GartaNia.Fundamentals.Model.HierachyItems.FormFolder = TryCast(newObject, GartaNia.Fundamentals.Model.HierachyItems.FormFolder)
+        Dim fm As GartaNia.Fundamentals.Model.HierachyItems.Organization.FormFolder = TryCast(newObject, GartaNia.Fundamentals.Model.HierachyItems.Organization.FormFolder)
         If fm IsNot Nothing Then
           fm.FileId = GetInteger(currentElement, "fileId")
           fm.Description = GetString(currentElement, "description")
@@ -1142,19 +1142,19 @@ Namespace Model.HierachyItems.Organization
           fm.ParentFileIsLocked = GetBoolean(currentElement, "parentFileIsLocked")
         End If
 
-        Dim fd As GartaNia.Fundamentals.Model.HierachyItems.FormData = TryCast(newObject, GartaNia.Fundamentals.Model.HierachyItems.FormData)
+        Dim fd As GartaNia.Fundamentals.Model.HierachyItems.Organization.FormData = TryCast(newObject, GartaNia.Fundamentals.Model.HierachyItems.Organization.FormData)
         If fd IsNot Nothing Then
           fd.CustomData = GetString(currentElement, "customData")
           fd.FileId = GetInteger(currentElement, "fileId")
           fd.FormName = GetString(currentElement, "formName")
         End If
 
-        Dim favFolder As FavouriteFolder = TryCast(newObject, GartaNia.Fundamentals.Model.HierachyItems.FavouriteFolder)
+        Dim favFolder As FavouriteFolder = TryCast(newObject, GartaNia.Fundamentals.Model.HierachyItems.Organization.FavouriteFolder)
         If favFolder IsNot Nothing Then
           favFolder.TableId = GetInteger(currentElement, "tableId")
         End If
 
-        Dim contactFolder As GartaNia.Fundamentals.Model.HierachyItems.Contact = TryCast(newObject, GartaNia.Fundamentals.Model.HierachyItems.Contact)
+        Dim contactFolder As GartaNia.Fundamentals.Model.HierachyItems.Organization.Contact = TryCast(newObject, GartaNia.Fundamentals.Model.HierachyItems.Organization.Contact)
         If contactFolder IsNot Nothing Then
           contactFolder.SynchronizeSource = GetInteger(currentElement, "synchronizeSource")
           contactFolder.SynchronizeIdentifier = GetString(currentElement, "synchronizeIdentifier")
@@ -1170,7 +1170,7 @@ Namespace Model.HierachyItems.Organization
           End If
         End If
 
-        Dim curEmailGroup As GartaNia.Fundamentals.Model.HierachyItems.EmailGroup = TryCast(newObject, GartaNia.Fundamentals.Model.HierachyItems.EmailGroup)
+        Dim curEmailGroup As GartaNia.Fundamentals.Model.HierachyItems.Organization.EmailGroup = TryCast(newObject, GartaNia.Fundamentals.Model.HierachyItems.Organization.EmailGroup)
         If curEmailGroup IsNot Nothing Then
           curEmailGroup.Expanded = GetBoolean(currentElement, "expanded")
           curEmailGroup.SubitemsNumber = GetInteger(currentElement, "subitemsNumber")
@@ -1179,7 +1179,7 @@ Namespace Model.HierachyItems.Organization
           curEmailGroup.EndDate = GetDate(currentElement, "endDate")
         End If
 
-        Dim curConversationEmails As GartaNia.Fundamentals.Model.HierachyItems.EmailConversationGroup = TryCast(newObject, GartaNia.Fundamentals.Model.HierachyItems.EmailConversationGroup)
+        Dim curConversationEmails As GartaNia.Fundamentals.Model.HierachyItems.Organization.EmailConversationGroup = TryCast(newObject, GartaNia.Fundamentals.Model.HierachyItems.Organization.EmailConversationGroup)
         If curConversationEmails IsNot Nothing Then
           curConversationEmails.Expanded = GetBoolean(currentElement, "expanded")
           curConversationEmails.DatePeriod = CType(GetInteger(currentElement, "datePeriod"), EmailGroupDatePeriod)

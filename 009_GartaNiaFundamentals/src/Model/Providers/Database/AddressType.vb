@@ -338,7 +338,7 @@ Public Class AddressType
             dataCommand.CommandType = CommandType.StoredProcedure
             gartaNiaConnection.Open()
             dataCommand.ExecuteNonQuery()
-            ' Read after execution. Convert.ToInt32 turns DBNull into an InvalidCastException, not
+            ' Read after execution. System.Convert.ToInt32 turns DBNull into an InvalidCastException, not
             ' 0.
             returnId = System.Convert.ToInt32(dataCommand.Parameters("@ReturnId").Value)
 

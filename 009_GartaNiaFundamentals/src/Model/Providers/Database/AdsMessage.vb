@@ -131,13 +131,13 @@ Namespace Model.Providers.Database
     ''' result yields an empty list.
     ''' </summary>
     Public Overrides Function LoadAll() As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.AdsMessage)
-      Dim Messages As New GartaNiaObjectList(Of LicenseManager.AdsMessage)
+      Dim Messages As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.AdsMessage)
       Dim dr As AdsMessageLoadAll = Nothing
 
       Try
         dr = New AdsMessageLoadAll(AdsMessageLoadAll_DR())
         Do While dr.Read
-          Dim Message As New LicenseManager.AdsMessage(DatabaseProvider)
+          Dim Message As New GartaNia.Fundamentals.Model.LicenseManager.AdsMessage(DatabaseProvider)
           FillProperties(Message, dr)
           Messages.Add(Message)
         Loop
@@ -293,7 +293,7 @@ Namespace Model.Providers.Database
     ''' returned, so callers cannot test for Nothing the way they can with LoadById.
     ''' </summary>
     Public Overrides Function LoadByCustomer(ByVal customerName As String, ByVal encryptedDatabaseNameHash As Byte()) As GartaNia.Fundamentals.Model.LicenseManager.AdsMessage
-      Dim adsMessage As LicenseManager.AdsMessage = New LicenseManager.AdsMessage(DatabaseProvider)
+      Dim adsMessage As GartaNia.Fundamentals.Model.LicenseManager.AdsMessage = New GartaNia.Fundamentals.Model.LicenseManager.AdsMessage(DatabaseProvider)
       Dim dr As AdsMessageLoadByCustomer = Nothing
 
       Try
@@ -386,13 +386,13 @@ Namespace Model.Providers.Database
     ''' Returns Nothing when no message has this id.
     ''' </summary>
     Public Overrides Function LoadById(ByVal adsMessageId As Integer) As GartaNia.Fundamentals.Model.LicenseManager.AdsMessage
-      Dim adsMessage As LicenseManager.AdsMessage = Nothing
+      Dim adsMessage As GartaNia.Fundamentals.Model.LicenseManager.AdsMessage = Nothing
       Dim dr As AdsMessageLoadById = Nothing
 
       Try
         dr = New AdsMessageLoadById(AdsMessageLoadById_DR(adsMessageId))
         If dr.Read Then
-          adsMessage = New LicenseManager.AdsMessage(DatabaseProvider)
+          adsMessage = New GartaNia.Fundamentals.Model.LicenseManager.AdsMessage(DatabaseProvider)
           ' Fills the fields inline because there is no FillProperties overload for
           ' AdsMessageLoadById. This must be kept in step with the other two loads.
           With adsMessage

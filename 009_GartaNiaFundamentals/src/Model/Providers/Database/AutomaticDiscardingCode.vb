@@ -238,7 +238,7 @@ Namespace Model.Providers.Database
       cmd.CommandType = CommandType.StoredProcedure
       cn.Open()
 
-      ' A DBNull scalar makes Convert.ToDateTime throw InvalidCastException, so the procedure must
+      ' A DBNull scalar makes System.Convert.ToDateTime throw InvalidCastException, so the procedure must
       ' return a date for every call.
       Dim localTimeDateTime = System.Convert.ToDateTime(cmd.ExecuteScalar())
       ' The offset is the one in force now, not the one on the returned date. With +60 now, a

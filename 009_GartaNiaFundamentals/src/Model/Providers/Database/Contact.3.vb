@@ -505,7 +505,7 @@ Namespace Model.Providers.Database
             noizeWordsLists.Add(noise)
 
             ' A filter is created when none was passed, so the noise lists always have a target.
-            If searchFilter Is Nothing Then searchFilter = New SearchFilter.SearchFilter(provider)
+            If searchFilter Is Nothing Then searchFilter = New GartaNia.Fundamentals.Model.SearchFilter.SearchFilter(provider)
             searchFilter.SetNoiseLists(noizeWordsLists)
 
             ' NoiseWords is read through the type, so it is Shared: it reflects the lists set just

@@ -17,7 +17,7 @@ Namespace Model.Providers.Database
 
             ' This is an admin setting, read once per call. When it is False the custom values are
             ' not preloaded, and the lazy extraction below is passed False as well.
-            Dim includeCustomFields As Boolean = CType(Settings.AllSettings(GartaNia.Fundamentals.Model.Setting.SettingEnum.explorer_list_include_custom_fields).Value, Setting.BooleanValue)(GartaNia.Fundamentals.Model.Setting.TypeSetting.AdminSetting)
+            Dim includeCustomFields As Boolean = CType(Settings.AllSettings(GartaNia.Fundamentals.Model.Setting.SettingEnum.explorer_list_include_custom_fields).Value, GartaNia.Fundamentals.Model.Setting.BooleanValue)(GartaNia.Fundamentals.Model.Setting.TypeSetting.AdminSetting)
             Dim dictionaryColumnTextValues As Dictionary(Of String, String)
             Dim dictionaryRawValues As Dictionary(Of String, String)
             Dim tmpColumns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
@@ -72,7 +72,7 @@ Namespace Model.Providers.Database
                             Dim fieldType As Enums.Designer.BaseFieldType = fieldNameType(fieldName.ToLower())
                             Dim value As String = String.Empty
                             If fieldType = Enums.Designer.BaseFieldType.BuiltInDateOrText Then
-                                Dim builtInFieldValue As Enums.Designer.BuiltInField = MetaForms.Field.GetBuiltInFieldEnumValueFromString(fieldName)
+                                Dim builtInFieldValue As Enums.Designer.BuiltInField = Global.GartaNia.Fundamentals.Model.MetaForms.Field.GetBuiltInFieldEnumValueFromString(fieldName)
                                 value = GetSystemFieldValue(builtInFieldValue, contact, localOffsetHoursSummer, localOffsetHoursWinter, dateFormat, timeFormat, explorerViewRowCount)
                             Else
                                 Try
@@ -82,7 +82,7 @@ Namespace Model.Providers.Database
                                         ' stored as empty strings, so later lookups find a key
                                         ' instead of extracting again.
                                         If customFieldsLoaded = False Then
-                                            customFieldValues = Explorers.ObjectCustomFieldValue.ExtractByObjectId(DatabaseProvider, contact.ContactId, TableId.contact, includeCustomFields, "")
+                                            customFieldValues = Global.GartaNia.Fundamentals.Model.Explorers.ObjectCustomFieldValue.ExtractByObjectId(DatabaseProvider, contact.ContactId, TableId.contact, includeCustomFields, "")
                                             customFieldsLoaded = True
                                             If customFieldValues IsNot Nothing Then
                                                 For Each item As GartaNia.Fundamentals.Model.Explorers.ObjectCustomFieldValue In customFieldValues
@@ -361,7 +361,7 @@ Namespace Model.Providers.Database
                 myConnection.Close()
             End Try
             ' Output parameter values stay readable after the connection is closed. If the
-            ' procedure leaves one of them NULL, Convert.ToInt32 throws on DBNull instead of
+            ' procedure leaves one of them NULL, System.Convert.ToInt32 throws on DBNull instead of
             ' returning 0.
             totalContactsInList = System.Convert.ToInt32(myCommand.Parameters("@totalContactsInList").Value)
             totalContactsInLetter = System.Convert.ToInt32(myCommand.Parameters("@totalContactsInLetter").Value)
@@ -401,7 +401,7 @@ Namespace Model.Providers.Database
                     ' Parameter tracking runs only when the debug file exists. Any failure in the
                     ' check or the tracking is swallowed, so it cannot stop the load.
                     If Model.General.Debug_CheckExistsDebugFile("DEBUG_111219.txt") Then
-                        General.SQLCommand_TrackParameters(LoadFilteredCommand)
+                        Global.GartaNia.Fundamentals.Model.General.SQLCommand_TrackParameters(LoadFilteredCommand)
                     End If
                 Catch ex As Exception
                 End Try
@@ -428,7 +428,7 @@ Namespace Model.Providers.Database
                 LoadFilteredLetterCommand.CommandType = CommandType.StoredProcedure
                 Try
                     If Model.General.Debug_CheckExistsDebugFile("DEBUG_111219.txt") Then
-                        General.SQLCommand_TrackParameters(LoadFilteredLetterCommand)
+                        Global.GartaNia.Fundamentals.Model.General.SQLCommand_TrackParameters(LoadFilteredLetterCommand)
                     End If
                 Catch ex As Exception
                 End Try

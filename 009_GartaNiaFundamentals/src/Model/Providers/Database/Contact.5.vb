@@ -154,7 +154,7 @@ Namespace Model.Providers.Database
                     CType(DatabaseProvider.Part, Part).SaveList(contact, logEntryDataId, logEntryId, Model.Part.Part.CopyPartsFromDocumentToParentFile.NoCopy, True, True, userId)
                 End If
 
-                Conversation.SaveListForObject(DatabaseProvider, contact.ContactId, TableId.Companies, contact.ConversationItems, logEntryId, logEntryDataId)
+                Global.GartaNia.Fundamentals.Model.ConversationV2.Conversation.SaveListForObject(DatabaseProvider, contact.ContactId, TableId.Companies, contact.ConversationItems, logEntryId, logEntryDataId)
 
             Finally
                 ' The connection stays open while all the child lists above are saved, and the
@@ -220,7 +220,7 @@ Namespace Model.Providers.Database
 
             ' The delete log entry is written before the row is removed. If the delete then fails,
             ' the entry remains.
-            Log.LogEntry.Log(DatabaseProvider, contactId, TableId.Companies, DatabaseProvider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.Delete, "", "", 0)
+            GartaNia.Fundamentals.Model.Log.LogEntry.Log(DatabaseProvider, contactId, TableId.Companies, DatabaseProvider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.Delete, "", "", 0)
 
             Dim con As SqlConnection = New SqlConnection(DatabaseProvider.ConnectionString)
             Dim cmd As SqlCommand = New SqlCommand("Contact_Delete", con)
@@ -249,7 +249,7 @@ Namespace Model.Providers.Database
             ' Every id is logged before the procedure runs, so a non-numeric entry makes CType
             ' throw before anything is deleted.
             For Each s As String In contacts
-                If String.IsNullOrEmpty(s) = False Then Log.LogEntry.Log(DatabaseProvider, CType(s, Integer), TableId.Companies, DatabaseProvider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.Delete, "", "", 0)
+                If String.IsNullOrEmpty(s) = False Then GartaNia.Fundamentals.Model.Log.LogEntry.Log(DatabaseProvider, CType(s, Integer), TableId.Companies, DatabaseProvider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.Delete, "", "", 0)
             Next
 
             Dim con As SqlConnection = New SqlConnection(DatabaseProvider.ConnectionString)
@@ -431,7 +431,7 @@ Namespace Model.Providers.Database
         Public Overrides Sub Merge(sourceRecordId As Integer, destinationRecordId As Integer, override As Boolean)
 
             ' Only the source record is logged, before the merge procedure runs.
-            Log.LogEntry.Log(DatabaseProvider, sourceRecordId, TableId.Companies, DatabaseProvider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.JoinCompanies, "", "", 0)
+            GartaNia.Fundamentals.Model.Log.LogEntry.Log(DatabaseProvider, sourceRecordId, TableId.Companies, DatabaseProvider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.JoinCompanies, "", "", 0)
 
             Dim con As SqlConnection = New SqlConnection(DatabaseProvider.ConnectionString)
             Dim cmd As SqlCommand = New SqlCommand("Contact_CompanyMerge", con)
@@ -469,7 +469,7 @@ Namespace Model.Providers.Database
 
             ' The log entry is written after the procedure succeeds, under the person id with
             ' TableId.Companies. DisablePrimaryPerson writes no log entry.
-            Log.LogEntry.Log(DatabaseProvider, personId, TableId.Companies, DatabaseProvider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.SetAsPrimaryPerson, "", "", 0)
+            GartaNia.Fundamentals.Model.Log.LogEntry.Log(DatabaseProvider, personId, TableId.Companies, DatabaseProvider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.SetAsPrimaryPerson, "", "", 0)
         End Sub
 
         ''' <summary>
@@ -584,9 +584,9 @@ Namespace Model.Providers.Database
                     objectData = New Model.AddressBook.Person(Provider)
                     FillProperties(objectData, dataReader)
                     ' we have read all the objecte datas from the database, look now for the children
-                    Dim _ads As Users.ReadOnlyAddressCollection = objectData.Addresses
-                    Dim _ets As Users.ReadOnlyEmailAddressCollection = objectData.EmailAddresses
-                    Dim _pns As Users.ReadOnlyPhoneCollection = objectData.Phones
+                    Dim _ads = objectData.Addresses
+                    Dim _ets = objectData.EmailAddresses
+                    Dim _pns = objectData.Phones
                     Dim _pls = objectData.PartList
                 End If
             Finally
@@ -645,7 +645,7 @@ Namespace Model.Providers.Database
             ' A primary address, e-mail or phone is attached only when the row carries a positive
             ' id for it; otherwise that property is left unset.
             If dr.AddressId > 0 Then
-                Dim newAddress As Users.Address = New Users.Address(DatabaseProvider)
+                Dim newAddress As GartaNia.Fundamentals.Model.Users.Address = New GartaNia.Fundamentals.Model.Users.Address(DatabaseProvider)
                 newAddress.AddressId = dr.AddressId
                 newAddress.AddressTypeId = dr.AddressTypeId
                 newAddress.City = dr.City
@@ -662,7 +662,7 @@ Namespace Model.Providers.Database
             End If
 
             If dr.EmailAddressId > 0 Then
-                Dim newEmail As Users.EmailAddress = New Users.EmailAddress(DatabaseProvider)
+                Dim newEmail As GartaNia.Fundamentals.Model.Users.EmailAddress = New GartaNia.Fundamentals.Model.Users.EmailAddress(DatabaseProvider)
                 newEmail.Address = dr.Email
                 newEmail.EmailAddressTypeId = dr.EmailTypeId
                 newEmail.EmailAddressId = dr.EmailAddressId
@@ -673,7 +673,7 @@ Namespace Model.Providers.Database
             End If
 
             If dr.PhoneId > 0 Then
-                Dim newPhone As Users.Phone = New Users.Phone(DatabaseProvider)
+                Dim newPhone As GartaNia.Fundamentals.Model.Users.Phone = New GartaNia.Fundamentals.Model.Users.Phone(DatabaseProvider)
                 newPhone.PhoneId = dr.PhoneId
                 newPhone.PhoneNumber = dr.PhoneNumber
                 newPhone.PhoneTypeId = dr.PhoneTypeId

@@ -50,7 +50,7 @@ Namespace Model.Providers.Database
             ' Log entries are written only after the reader is closed, so the log calls never run
             ' while the reader holds its connection. A failure while reading logs nothing.
             For Each item As Model.AddressBook.Contact In result
-                If logAction Then LogEntry.Log(DatabaseProvider, item.ContactId, TableId.Contact, DatabaseProvider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.ViewProperties, "", "", 0)
+                If logAction Then GartaNia.Fundamentals.Model.Log.LogEntry.Log(DatabaseProvider, item.ContactId, TableId.Contact, DatabaseProvider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.ViewProperties, "", "", 0)
             Next
 
             Return result
@@ -338,7 +338,7 @@ Namespace Model.Providers.Database
                 ' against the person id with TableId.Contact.
                 If nc.IsPrimaryPerson Then
                     If existingPersons.Where(Function(c) c.PersonId = nc.PersonId).Count = 0 OrElse Not existingPersons.Where(Function(c) c.PersonId = nc.PersonId).FirstOrDefault.IsPrimaryPerson Then
-                        LogEntry.Log(DatabaseProvider, nc.PersonId, TableId.Contact, DatabaseProvider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.SetAsPrimaryPerson, "", "", 0)
+                        GartaNia.Fundamentals.Model.Log.LogEntry.Log(DatabaseProvider, nc.PersonId, TableId.Contact, DatabaseProvider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.SetAsPrimaryPerson, "", "", 0)
                     End If
                 End If
             Next

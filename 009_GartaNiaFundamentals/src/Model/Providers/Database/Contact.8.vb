@@ -636,7 +636,7 @@ Namespace Model.Providers.Database
 					debugInfo.AppendLine(String.Format("maxCountInResult: {0}", maxCountInResult.ToString()))
 				End If
 
-				General.Debug_CheckExistsDebugFileAndTrackToIt(debugInfo.ToString(), "DEBUG_111219.txt")
+				Global.GartaNia.Fundamentals.Model.General.Debug_CheckExistsDebugFileAndTrackToIt(debugInfo.ToString(), "DEBUG_111219.txt")
 
 			Catch ex As Exception
 			End Try

@@ -63,7 +63,7 @@ Namespace Model.Providers.Database
 
             'Primary address
             If dr.AddressId > 0 Then
-                Dim address = New Users.Address(DatabaseProvider)
+                Dim address = New GartaNia.Fundamentals.Model.Users.Address(DatabaseProvider)
                 address.AddressId = dr.AddressId
                 address.AddressTypeId = dr.AddressTypeId
                 address.City = dr.City
@@ -84,7 +84,7 @@ Namespace Model.Providers.Database
 
             'Primary email address
             If dr.EmailAddressId > 0 Then
-                Dim email = New Users.EmailAddress(DatabaseProvider)
+                Dim email = New GartaNia.Fundamentals.Model.Users.EmailAddress(DatabaseProvider)
                 email.Address = dr.Email
                 email.EmailAddressTypeId = dr.EmailTypeId
                 email.EmailAddressId = dr.EmailAddressId
@@ -98,7 +98,7 @@ Namespace Model.Providers.Database
 
             'Primary phone
             If dr.PhoneId > 0 Then
-                Dim phone = New Users.Phone(DatabaseProvider)
+                Dim phone = New GartaNia.Fundamentals.Model.Users.Phone(DatabaseProvider)
                 phone.PhoneId = dr.PhoneId
                 phone.PhoneNumber = dr.PhoneNumber
                 phone.PhoneTypeId = dr.PhoneTypeId
@@ -142,7 +142,7 @@ Namespace Model.Providers.Database
 
             'Primary address
             If dr.AddressId > 0 Then
-                Dim address = New Users.Address(DatabaseProvider)
+                Dim address = New GartaNia.Fundamentals.Model.Users.Address(DatabaseProvider)
                 address.AddressId = dr.AddressId
                 address.AddressTypeId = dr.AddressTypeId
                 address.City = dr.City
@@ -160,7 +160,7 @@ Namespace Model.Providers.Database
 
             'Primary email address
             If dr.EmailAddressId > 0 Then
-                Dim email = New Users.EmailAddress(DatabaseProvider)
+                Dim email = New GartaNia.Fundamentals.Model.Users.EmailAddress(DatabaseProvider)
                 email.Address = dr.Email
                 email.EmailAddressTypeId = dr.EmailTypeId
                 email.EmailAddressId = dr.EmailAddressId
@@ -174,7 +174,7 @@ Namespace Model.Providers.Database
 
             'Primary phone
             If dr.PhoneId > 0 Then
-                Dim phone = New Users.Phone(DatabaseProvider)
+                Dim phone = New GartaNia.Fundamentals.Model.Users.Phone(DatabaseProvider)
                 phone.PhoneId = dr.PhoneId
                 phone.PhoneNumber = dr.PhoneNumber
                 phone.PhoneTypeId = dr.PhoneTypeId
@@ -226,8 +226,8 @@ Namespace Model.Providers.Database
                 ' Any exception from tracing is swallowed, so the debug check can never stop the
                 ' search. The trace runs after every parameter and the command type are set, so it
                 ' sees the complete call.
-                If General.Debug_CheckExistsDebugFile("DEBUG_111219.txt") Then
-                    General.SQLCommand_TrackParameters(command)
+                If Global.GartaNia.Fundamentals.Model.General.Debug_CheckExistsDebugFile("DEBUG_111219.txt") Then
+                    Global.GartaNia.Fundamentals.Model.General.SQLCommand_TrackParameters(command)
                 End If
             Catch ex As Exception
             End Try
@@ -311,7 +311,7 @@ Namespace Model.Providers.Database
                             ' emailsTemp is never read afterwards. The property read right after
                             ' clearing it is the only effect of these two lines, so removing the
                             ' local also removes that read.
-                            Dim emailsTemp As GartaNiaObjectList(Of Users.EmailAddress) = concreteObject.EmailAddresses
+                            Dim emailsTemp As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Users.EmailAddress) = concreteObject.EmailAddresses
                         End If
                         objectList.Add(concreteObject)
 
@@ -422,7 +422,7 @@ Namespace Model.Providers.Database
 
             'Primary address
             If dr.AddressId > 0 Then
-                Dim address = New Users.Address(DatabaseProvider)
+                Dim address = New GartaNia.Fundamentals.Model.Users.Address(DatabaseProvider)
                 address.AddressId = dr.AddressId
                 address.AddressTypeId = dr.AddressTypeId
                 address.City = dr.City
@@ -440,7 +440,7 @@ Namespace Model.Providers.Database
 
             'Primary email address
             If dr.EmailAddressId > 0 Then
-                Dim email = New Users.EmailAddress(DatabaseProvider)
+                Dim email = New GartaNia.Fundamentals.Model.Users.EmailAddress(DatabaseProvider)
                 email.Address = dr.Email
                 email.EmailAddressTypeId = dr.EmailTypeId
                 email.EmailAddressId = dr.EmailAddressId
@@ -454,7 +454,7 @@ Namespace Model.Providers.Database
 
             'Primary phone
             If dr.PhoneId > 0 Then
-                Dim phone = New Users.Phone(DatabaseProvider)
+                Dim phone = New GartaNia.Fundamentals.Model.Users.Phone(DatabaseProvider)
                 phone.PhoneId = dr.PhoneId
                 phone.PhoneNumber = dr.PhoneNumber
                 phone.PhoneTypeId = dr.PhoneTypeId
@@ -564,7 +564,7 @@ Namespace Model.Providers.Database
                             ' after clearing it is the only effect here, since emailsTemp is never
                             ' used.
                             concreteObject.EmailAddresses = Nothing
-                            Dim emailsTemp As GartaNiaObjectList(Of Users.EmailAddress) = concreteObject.EmailAddresses
+                            Dim emailsTemp As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Users.EmailAddress) = concreteObject.EmailAddresses
                         End If
 
                         objectList.Add(concreteObject)
@@ -593,7 +593,7 @@ Namespace Model.Providers.Database
                 ' This block runs only when Debug_CheckExistsDebugFile returns True, and it
                 ' swallows every exception, so logging can never change the returned list.
                 ' countContacts also includes entries that fall in neither sub-count.
-                If General.Debug_CheckExistsDebugFile("DEBUG_111219.txt") Then
+                If Global.GartaNia.Fundamentals.Model.General.Debug_CheckExistsDebugFile("DEBUG_111219.txt") Then
                     Dim countContacts As Integer = 0
                     Dim countCompanies As Integer = 0
                     Dim countPersons As Integer = 0
@@ -614,7 +614,7 @@ Namespace Model.Providers.Database
 
                     ' The counters are written as they came back from the loader, not as counts of
                     ' objectList.
-                    General.Debug_CheckExistsDebugFileAndTrackToIt(String.Format("Result of +++ LoadFiltered +++: {0}", countContacts.ToString) + vbNewLine +
+                    Global.GartaNia.Fundamentals.Model.General.Debug_CheckExistsDebugFileAndTrackToIt(String.Format("Result of +++ LoadFiltered +++: {0}", countContacts.ToString) + vbNewLine +
                                                         debugString + vbNewLine +
                                                         String.Format("contacts: {0} (companies: {1}, persons: {2})", countContacts.ToString, countCompanies.ToString, countPersons.ToString) + vbNewLine +
                                                         String.Format("TotalContactsInList: {0}", totalContactsInList.ToString) + vbNewLine +

@@ -358,7 +358,7 @@ Namespace Model.Providers.Database
             ' The log entry is written only after the reader and its connection are closed, and
             ' only when a contact was found.
             If ObjectData IsNot Nothing Then
-                If logAction Then LogEntry.Log(DatabaseProvider, ObjectData.ContactId, TableId.Contacts, DatabaseProvider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.ViewProperties, "", "", 0)
+                If logAction Then GartaNia.Fundamentals.Model.Log.LogEntry.Log(DatabaseProvider, ObjectData.ContactId, TableId.Contacts, DatabaseProvider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.ViewProperties, "", "", 0)
             End If
             Return ObjectData
         End Function

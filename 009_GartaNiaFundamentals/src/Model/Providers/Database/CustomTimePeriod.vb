@@ -65,8 +65,8 @@ Namespace Model.Providers.Database
     ''' </summary>
     Public Overrides Function Save(customTimePeriod As Model.CustomTimePeriod) As Integer
       Dim Result As Integer
-      Dim cn As New SqlClient.SqlConnection(Me.DatabaseProvider.ConnectionString)
-      Dim cm As New SqlClient.SqlCommand("CustomTimePeriod_Save", cn)
+      Dim cn As New Microsoft.Data.SqlClient.SqlConnection(Me.DatabaseProvider.ConnectionString)
+      Dim cm As New Microsoft.Data.SqlClient.SqlCommand("CustomTimePeriod_Save", cn)
       Try
         With cm.Parameters
           .Add("@CustomTimePeriodId", SqlDbType.Int).Value = customTimePeriod.CustomTimePeriodId
@@ -108,8 +108,8 @@ Namespace Model.Providers.Database
 
     Public Overrides Function Delete(customTimePeriodId As Integer) As Integer
       Dim Result As Integer
-      Dim cn As New SqlClient.SqlConnection(Me.DatabaseProvider.ConnectionString)
-      Dim cm As New SqlClient.SqlCommand("CustomTimePeriod_Delete", cn)
+      Dim cn As New Microsoft.Data.SqlClient.SqlConnection(Me.DatabaseProvider.ConnectionString)
+      Dim cm As New Microsoft.Data.SqlClient.SqlCommand("CustomTimePeriod_Delete", cn)
       Try
         With cm.Parameters
           .Add("@CustomTimePeriodId", SqlDbType.Int).Value = customTimePeriodId
@@ -134,8 +134,8 @@ Namespace Model.Providers.Database
     ''' </summary>
     Public Overrides Function CheckName(name As String) As Boolean
       Dim Result As Boolean
-      Dim cn As New SqlClient.SqlConnection(Me.DatabaseProvider.ConnectionString)
-      Dim cm As New SqlClient.SqlCommand("CustomTimePeriod_CheckName", cn)
+      Dim cn As New Microsoft.Data.SqlClient.SqlConnection(Me.DatabaseProvider.ConnectionString)
+      Dim cm As New Microsoft.Data.SqlClient.SqlCommand("CustomTimePeriod_CheckName", cn)
 
       cm.Parameters.Add("@Name", SqlDbType.NVarChar, 100).Value = name
       cm.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
@@ -161,7 +161,7 @@ Namespace Model.Providers.Database
     Private Class CustomTimePeriodLoadAll
       Inherits Provider.StoredProcedureWrapperBase
 
-      Public Sub New(dataReader As SqlClient.SqlDataReader)
+      Public Sub New(dataReader As Microsoft.Data.SqlClient.SqlDataReader)
         MyBase.New(dataReader)
       End Sub
 
@@ -266,27 +266,27 @@ Namespace Model.Providers.Database
     ''' Ownership of the open connection passes to the returned reader, and the caller must close
     ''' it.
     ''' </summary>
-    Private Function CustomTimePeriodLoadAll_DR(loadOnlyEnabledItems As Boolean) As SqlClient.SqlDataReader
-      Dim cn As New SqlClient.SqlConnection(Me.DatabaseProvider.ConnectionString)
-      Dim cm As New SqlClient.SqlCommand("CustomTimePeriod_LoadAll", cn)
+    Private Function CustomTimePeriodLoadAll_DR(loadOnlyEnabledItems As Boolean) As Microsoft.Data.SqlClient.SqlDataReader
+      Dim cn As New Microsoft.Data.SqlClient.SqlConnection(Me.DatabaseProvider.ConnectionString)
+      Dim cm As New Microsoft.Data.SqlClient.SqlCommand("CustomTimePeriod_LoadAll", cn)
       cm.Parameters.Add("@LoadOnlyEnabledItems", SqlDbType.Bit).Value = loadOnlyEnabledItems
       cm.CommandType = CommandType.StoredProcedure
       cn.Open()
       Return cm.ExecuteReader(CommandBehavior.CloseConnection)
     End Function
 
-    Private Function CustomTimePeriodLoadByName_DR(name As String) As SqlClient.SqlDataReader
-      Dim cn As New SqlClient.SqlConnection(Me.DatabaseProvider.ConnectionString)
-      Dim cm As New SqlClient.SqlCommand("CustomTimePeriod_LoadByName", cn)
+    Private Function CustomTimePeriodLoadByName_DR(name As String) As Microsoft.Data.SqlClient.SqlDataReader
+      Dim cn As New Microsoft.Data.SqlClient.SqlConnection(Me.DatabaseProvider.ConnectionString)
+      Dim cm As New Microsoft.Data.SqlClient.SqlCommand("CustomTimePeriod_LoadByName", cn)
       cm.Parameters.Add("@Name", SqlDbType.NVarChar, 100).Value = name
       cm.CommandType = CommandType.StoredProcedure
       cn.Open()
       Return cm.ExecuteReader(CommandBehavior.CloseConnection)
     End Function
 
-    Private Function CustomTimePeriodLoadById_DR(id As Integer) As SqlClient.SqlDataReader
-      Dim cn As New SqlClient.SqlConnection(Me.DatabaseProvider.ConnectionString)
-      Dim cm As New SqlClient.SqlCommand("CustomTimePeriod_LoadById", cn)
+    Private Function CustomTimePeriodLoadById_DR(id As Integer) As Microsoft.Data.SqlClient.SqlDataReader
+      Dim cn As New Microsoft.Data.SqlClient.SqlConnection(Me.DatabaseProvider.ConnectionString)
+      Dim cm As New Microsoft.Data.SqlClient.SqlCommand("CustomTimePeriod_LoadById", cn)
       cm.Parameters.Add("@id", SqlDbType.Int).Value = id
       cm.CommandType = CommandType.StoredProcedure
       cn.Open()

@@ -90,7 +90,7 @@ Namespace Model.Providers.Database
                 Else
                     .DocumentUsageType = GartaNia.Fundamentals.Model.HierachyItems.Organization.Document.DocumentUsageTypes.Document
                 End If
-                .DocumentType = CType(OUDR.DocumentType, DocumentType)
+                .DocumentType = CType(OUDR.DocumentType, Enums.DocumentType)
                 .HasShortcut = OUDR.HasShortcut
                 .IsPublishedOnExternalSite = OUDR.IsPublishedOnExternalSite
                 .PermissionRootRecordId = OUDR.PermissionRootRecordId
@@ -113,7 +113,7 @@ Namespace Model.Providers.Database
                     .AgendaItem(False) = Fundamentals.Model.Agenda.AgendaItem.LoadById(Provider, .AgendaItemId)
                 End If
 
-                .DocumentDirection = CType(OUDR.DocumentDirection, DocumentDirection)
+                .DocumentDirection = CType(OUDR.DocumentDirection, Enums.DocumentDirection)
                 .Attachments = OUDR.Attachments
 
 
@@ -132,8 +132,8 @@ Namespace Model.Providers.Database
             Try
                 OUDR = New OrganizationHierachy_LoadDailyMail(OrganizationHierachy_LoadDailyMail_DR())
                 While OUDR.Read
-                    Dim rec As GartaNia.Fundamentals.Model.Document
-                    rec = New Document(DatabaseProvider)
+                    Dim rec As HierachyItems.Organization.Document
+                    rec = New HierachyItems.Organization.Document(DatabaseProvider)
                     FillProperties(rec, OUDR)
                     rec.IsShortCut = False
                     returnList.Add(rec)
@@ -219,7 +219,7 @@ Namespace Model.Providers.Database
             Try
                 OUDR = New OrganizationHierachy_LoadFormFoldersByParent(OrganizationHierachy_LoadFormFoldersByParent_DR(parentId, parentType))
                 While OUDR.Read
-                    Dim rec As FormFolder = New FormFolder(DatabaseProvider)
+                    Dim rec As HierachyItems.Organization.FormFolder = New HierachyItems.Organization.FormFolder(DatabaseProvider)
                     FillProperties(rec, OUDR)
                     returnList.Add(rec)
                 End While
@@ -230,7 +230,7 @@ Namespace Model.Providers.Database
             Try
                 OUDR2 = New OrganizationHierachy_LoadFormDatasByParent(OrganizationHierachy_LoadFormDatasByParent_DR(parentId, parentType))
                 While OUDR2.Read
-                    Dim rec As FormData = New FormData(DatabaseProvider)
+                    Dim rec As HierachyItems.Organization.FormData = New HierachyItems.Organization.FormData(DatabaseProvider)
                     FillProperties(rec, OUDR2)
                     returnList.Add(rec)
                 End While
@@ -251,8 +251,8 @@ Namespace Model.Providers.Database
                 OUDR = New OrganizationHierachy_LoadArchiveDocumentsByParent(OrganizationHierachy_LoadArchiveDocumentsByParent_DR(parentId, parentType, pageNumber))
                 Dim first = True
                 While OUDR.Read
-                    Dim rec As GartaNia.Fundamentals.Model.Document
-                    rec = New Document(DatabaseProvider)
+                    Dim rec As HierachyItems.Organization.Document
+                    rec = New HierachyItems.Organization.Document(DatabaseProvider)
                     ' The third argument is True only for the first row read, and False for every
                     ' later row on the page.
                     FillProperties(rec, OUDR, first)
@@ -316,8 +316,8 @@ Namespace Model.Providers.Database
             Try
                 OUDR = New OrganizationHierachy_LoadAutomaticDiscardingArchieveDocumentsByParent(OrganizationHierachy_LoadAutomaticDiscardingArchieveDocumentsByParent_DR(parentId))
                 While OUDR.Read
-                    Dim rec As Document
-                    rec = New Document(DatabaseProvider)
+                    Dim rec As HierachyItems.Organization.Document
+                    rec = New HierachyItems.Organization.Document(DatabaseProvider)
                     FillProperties(rec, OUDR)
                     returnList.Add(rec)
                 End While
@@ -358,8 +358,8 @@ Namespace Model.Providers.Database
             Try
                 OUDR = New OrganizationHierachy_LoadTemplateArchiveDocumentsByParent(OrganizationHierachy_LoadTemplateArchiveDocumentsByParent_DR(parentId, parentType))
                 While OUDR.Read
-                    Dim rec As GartaNia.Fundamentals.Model.Document
-                    rec = New Document(DatabaseProvider)
+                    Dim rec As HierachyItems.Organization.Document
+                    rec = New HierachyItems.Organization.Document(DatabaseProvider)
                     FillProperties(rec, OUDR)
                     rec.IsShortCut = False
                     returnList.Add(rec)
@@ -381,7 +381,7 @@ Namespace Model.Providers.Database
             Try
                 OUDR = New OrganizationHierachy_LoadOUsByParent(OrganizationHierachy_LoadOUsByParent_DR(parentId, parentType))
                 While OUDR.Read
-                    Dim rec As OrganizationalUnit = New OrganizationalUnit(DatabaseProvider)
+                    Dim rec As HierachyItems.Organization.OrganizationalUnit = New HierachyItems.Organization.OrganizationalUnit(DatabaseProvider)
                     FillProperties(rec, OUDR)
                     FillCustomColumnProperties(rec, columns, fieldNameTypes, dateFormat, timeFormat, explorerViewRowCount, localOffsetHoursSummer, localOffsetHoursWinter)
                     returnList.Add(rec)
@@ -414,7 +414,7 @@ Namespace Model.Providers.Database
             Try
                 OUDR = New OrganizationHierachy_LoadOUFoldersByParent(OrganizationHierachy_LoadOUFoldersByParent_DR(parentId, parentType))
                 While OUDR.Read
-                    Dim rec As OrganizationalUnitFolder = New OrganizationalUnitFolder(DatabaseProvider)
+                    Dim rec As HierachyItems.Organization.OrganizationalUnitFolder = New HierachyItems.Organization.OrganizationalUnitFolder(DatabaseProvider)
                     FillProperties(rec, OUDR)
                     FillCustomColumnProperties(rec, columns, fieldNameTypes, dateFormat, timeFormat, explorerViewRowCount, localOffsetHoursSummer, localOffsetHoursWinter)
                     returnList.Add(rec)
@@ -447,7 +447,7 @@ Namespace Model.Providers.Database
                     'the general archive might be at the root of the organization hierarchy: when the hierarchy is recursively build,
                     'the general archive should not recursively be shown once again in it's own general archive
                     If returnList.Where(Function(x) x.Id = OUDR.id).Count <= 0 Then
-                        Dim rec As FileFolder = New FileFolder(DatabaseProvider)
+                        Dim rec As HierachyItems.Organization.FileFolder = New HierachyItems.Organization.FileFolder(DatabaseProvider)
                         ' Unlike the other loaders, this FillProperties call also receives the
                         ' parent's type.
                         FillProperties(rec, OUDR, parentType)
@@ -483,7 +483,7 @@ Namespace Model.Providers.Database
             Try
                 OUDR = New OrganizationHierachy_LoadFormFoldersByParent(OrganizationHierachy_LoadFormFoldersByParent_DR(parentId, parentType))
                 While OUDR.Read
-                    Dim rec As FormFolder = New FormFolder(DatabaseProvider)
+                    Dim rec As HierachyItems.Organization.FormFolder = New HierachyItems.Organization.FormFolder(DatabaseProvider)
                     FillProperties(rec, OUDR)
                     FillCustomColumnProperties(rec, columns, fieldNameTypes, dateFormat, timeFormat, explorerViewRowCount, localOffsetHoursSummer, localOffsetHoursWinter)
                     ' The sorting columns are filled as well, so their values exist on each folder

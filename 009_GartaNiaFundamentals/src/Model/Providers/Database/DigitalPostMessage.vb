@@ -376,7 +376,7 @@ Namespace Model.Providers.Database
 
       Public ReadOnly Property ContactOptions As GartaNia.Fundamentals.Model.AddressBook.Contact.OptionsEnum
         Get
-          Return CType(GetInteger(_ContactOptions), AddressBook.Contact.OptionsEnum)
+          Return CType(GetInteger(_ContactOptions), GartaNia.Fundamentals.Model.AddressBook.Contact.OptionsEnum)
         End Get
       End Property
 
@@ -773,11 +773,11 @@ Namespace Model.Providers.Database
         Dim logEntryChanges As String = String.Empty
 
         If brj IsNot Nothing Then
-          logEntryChanges = Log.LogEntry.GetLogEntryDataString(logEntryChanges, "CPR", "", brs.CPR)
-          logEntryChanges = Log.LogEntry.GetLogEntryDataString(logEntryChanges, "TransmissionId", "", brj.TransmissionId)
-          logEntryChanges = Log.LogEntry.GetLogEntryDataString(logEntryChanges, "MessageUUId", "", brj.MessageUUId)
-          logEntryChanges = Log.LogEntry.GetLogEntryDataString(logEntryChanges, "ReceiptStatus", "", brj.ReceiptStatus)
-          logEntryChanges = Log.LogEntry.GetLogEntryDataString(logEntryChanges, "TimeStamp", "", brj.TimeStamp)
+          logEntryChanges = GartaNia.Fundamentals.Model.Log.LogEntry.GetLogEntryDataString(logEntryChanges, "CPR", "", brs.CPR)
+          logEntryChanges = GartaNia.Fundamentals.Model.Log.LogEntry.GetLogEntryDataString(logEntryChanges, "TransmissionId", "", brj.TransmissionId)
+          logEntryChanges = GartaNia.Fundamentals.Model.Log.LogEntry.GetLogEntryDataString(logEntryChanges, "MessageUUId", "", brj.MessageUUId)
+          logEntryChanges = GartaNia.Fundamentals.Model.Log.LogEntry.GetLogEntryDataString(logEntryChanges, "ReceiptStatus", "", brj.ReceiptStatus)
+          logEntryChanges = GartaNia.Fundamentals.Model.Log.LogEntry.GetLogEntryDataString(logEntryChanges, "TimeStamp", "", brj.TimeStamp)
 
           'Load Message By DocumentId then create Log entry based on MessageUUId and TableId = 5 (Message)
 
@@ -789,7 +789,7 @@ Namespace Model.Providers.Database
             Dim shipmentId As Integer = loadedMessage.ShipmentId
             Dim loadedShipment As Shipment = Shipment.LoadById(DatabaseProvider,shipmentId)
 
-            logEntryChanges = Log.LogEntry.GetLogEntryDataString(logEntryChanges, "ShipmentId", "", shipmentId.ToString)
+            logEntryChanges = GartaNia.Fundamentals.Model.Log.LogEntry.GetLogEntryDataString(logEntryChanges, "ShipmentId", "", shipmentId.ToString)
 
             if loadedShipment IsNot Nothing Then
               createdById = loadedShipment.CreatedBy
@@ -814,11 +814,11 @@ Namespace Model.Providers.Database
 
             ' Written only after the update succeeded. The entry goes to the document's log, keyed
             ' by brs.DocumentId.
-            Log.LogEntry.Log(DatabaseProvider, brs.DocumentId, TableId.Message, createdById, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.SentToDigitalMail, "", logEntryChanges, 0)
+            GartaNia.Fundamentals.Model.Log.LogEntry.Log(DatabaseProvider, brs.DocumentId, TableId.Message, createdById, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.SentToDigitalMail, "", logEntryChanges, 0)
 
           Catch ex As Exception
             ' A failure for one receipt is logged and the loop moves on to the next receipt.
-            Log.LogException.LogFromServer(DatabaseProvider, ex, True)
+            GartaNia.Fundamentals.Model.Log.LogException.LogFromServer(DatabaseProvider, ex, True)
           Finally
             connection.Close()
           End Try

@@ -54,7 +54,7 @@ Namespace Model.Providers.Database
             Catch ex As Exception
                 ' The error is logged and not rethrown. Rows read before the failure stay in the
                 ' list, so the caller may get a partial or empty list.
-                LogException.LogFromServer(DatabaseProvider, ex, True)
+                GartaNia.Fundamentals.Model.Log.LogException.LogFromServer(DatabaseProvider, ex, True)
             Finally
                 ' dr is Nothing when the procedure call itself failed, so there is no reader to
                 ' close.
@@ -148,7 +148,7 @@ Namespace Model.Providers.Database
             Catch ex As Exception
                 ' Save failures are logged and not rethrown, and the caller continues as if the
                 ' save happened.
-                LogException.LogFromServer(DatabaseProvider, ex, True)
+                GartaNia.Fundamentals.Model.Log.LogException.LogFromServer(DatabaseProvider, ex, True)
             Finally
                 Conn.Close()
             End Try

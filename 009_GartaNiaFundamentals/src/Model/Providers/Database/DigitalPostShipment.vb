@@ -65,7 +65,7 @@ Namespace Model.Providers.Database
 
           Try
             Dim logData As String = String.Empty
-            logData = Log.LogEntry.GetLogEntryDataString(logData, "Shipment Id", "", dataReaderId.ToString())
+            logData = GartaNia.Fundamentals.Model.Log.LogEntry.GetLogEntryDataString(logData, "Shipment Id", "", dataReaderId.ToString())
 
             ' The log entry falls back to the provider's current user when the shipment cannot be
             ' loaded. Otherwise it uses the loaded shipment's CreatedBy rather than the CreatedBy
@@ -79,9 +79,9 @@ Namespace Model.Providers.Database
 
             ' The entry is logged against the document, not the shipment. The shipment id is
             ' carried only inside logData.
-            Log.LogEntry.Log(Me.DatabaseProvider, dataReaderDocumentId, Enums.TableId.Document, userId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.SentToDigitalMail, "", logData, 0)
+            GartaNia.Fundamentals.Model.Log.LogEntry.Log(Me.DatabaseProvider, dataReaderDocumentId, Enums.TableId.Document, userId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.SentToDigitalMail, "", logData, 0)
           Catch ex As Exception
-            Log.LogException.LogFromServer(Me.DatabaseProvider, ex, True)
+            GartaNia.Fundamentals.Model.Log.LogException.LogFromServer(Me.DatabaseProvider, ex, True)
           End Try
 
           ' This load sits outside the inner Try blocks, so an exception here also ends the loop
@@ -116,15 +116,15 @@ Namespace Model.Providers.Database
               .Save()
             End With
           Catch ex As Exception
-            Log.LogException.LogFromServer(Me.DatabaseProvider, ex, True)
+            GartaNia.Fundamentals.Model.Log.LogException.LogFromServer(Me.DatabaseProvider, ex, True)
           End Try
 
           Try
             ' The e-mail is sent only to an enabled user who has a primary address. Otherwise
             ' nothing is sent and nothing is logged.
             If user IsNot Nothing AndAlso user.Disabled = False AndAlso user.PrimaryEmailAddress IsNot Nothing Then
-              Dim emailMessage = Email.EmailMessage.Create(Me.DatabaseProvider)
-              emailMessage.CallerId = Email.EmailMessage.Caller.DigitalPost
+              Dim emailMessage = Global.GartaNia.Fundamentals.Model.Email.EmailMessage.Create(Me.DatabaseProvider)
+              emailMessage.CallerId = Global.GartaNia.Fundamentals.Model.Email.EmailMessage.Caller.DigitalPost
               emailMessage.Priority = 40
               emailMessage.To = user.PrimaryEmailAddress.Address
               If dataReaderStatus = Shipment.StatusEnum.Completed Then
@@ -145,7 +145,7 @@ Namespace Model.Providers.Database
               emailMessage.Save()
             End If
           Catch ex As Exception
-            Log.LogException.LogFromServer(Me.DatabaseProvider, ex, True)
+            GartaNia.Fundamentals.Model.Log.LogException.LogFromServer(Me.DatabaseProvider, ex, True)
           End Try
 
         Loop

@@ -312,7 +312,7 @@ Namespace Model.Providers.Database
                     End If
 
                     If loadAllProperties Then
-                        document.ExternalPublishList = ExternalPublish.ExternalPublishedElement.LoadByRecordId(DatabaseProvider, document.Id, TableId.Document, True)
+                        document.ExternalPublishList = GartaNia.Fundamentals.Model.ExternalPublish.ExternalPublishedElement.LoadByRecordId(DatabaseProvider, document.Id, TableId.Document, True)
                         ' Excel references load only when the license module is present and the
                         ' extension qualifies. Failing either check leaves
                         ' ReferencedExcelDocuments untouched.

@@ -62,13 +62,13 @@ Namespace Model.Providers.Database
         ''' fails with a deadlock.
         ''' </summary>
         Private Function CheckInRetry(documentVersion As GartaNia.Fundamentals.Model.DocumentVersion, documentId As Integer, actionType As ActionType, docsOpen As Boolean, userId As Integer, logActionType As GartaNia.Fundamentals.Model.Log.LogEntry.ActionType, setlastEditedDate As Boolean, pathToThumbnail As String, setCurrentPublished As Boolean, lastEditedDate As Date, publishedDate As Date, skipChangingLastEditedPublished As Boolean, ByRef feedBackMessages As String, ByRef prev_pathToThumbnail As String) As Integer
-            If General.DEBUG_74439 Then
+            If Global.GartaNia.Fundamentals.Model.General.DEBUG_74439 Then
                 Dim stringBuilder As New StringBuilder()
                 If Not String.IsNullOrEmpty(documentVersion.Description) Then stringBuilder.AppendLine($"documentVersion.Description: {documentVersion.Description}")
                 stringBuilder.AppendLine($"actionType (@ActionType): {actionType.ToString()} ({CType(actionType, Integer).ToString()})")
                 stringBuilder.AppendLine($"logActionType (@logActionType): {logActionType.ToString()} ({CType(logActionType, Integer).ToString()})")
                 stringBuilder.AppendLine($"documentVersion.ActionId (@ActionId): {documentVersion.ActionId.ToString()} ({CType(documentVersion.ActionId, Integer).ToString()})")
-                General.Track(stringBuilder.ToString())
+                Global.GartaNia.Fundamentals.Model.General.Track(stringBuilder.ToString())
             End If
 
             ' Order matters: -1 is replaced by the provider's user first, so if that user id is 0
@@ -171,7 +171,7 @@ Namespace Model.Providers.Database
 
             ' Runs before the output and return parameters are added, so the trace lists only the
             ' input values.
-            If General.DEBUG_74439 Then General.SQLCommand_TrackParameters(command)
+            If Global.GartaNia.Fundamentals.Model.General.DEBUG_74439 Then Global.GartaNia.Fundamentals.Model.General.SQLCommand_TrackParameters(command)
 
             command.Parameters.Add("@FeedBackMessages", SqlDbType.NVarChar, 2000).Direction = ParameterDirection.Output
             ' Size -1 is nvarchar(max), so the previous thumbnail path is not truncated.
@@ -297,7 +297,7 @@ Namespace Model.Providers.Database
 
             For i As Integer = 0 To (idArray.Count - 1)
                 For Each objectdata As GartaNia.Fundamentals.Model.Document In ObjectList
-                    ' Convert.ToInt32 throws on an entry that is not a number, including the empty
+                    ' System.Convert.ToInt32 throws on an entry that is not a number, including the empty
                     ' entry after a trailing comma.
                     If System.Convert.ToInt32(idArray(i)) = objectdata.Id Then
                         ObjectListSorted.Add(objectdata)
@@ -343,7 +343,7 @@ Namespace Model.Providers.Database
                 .LastUsed = DateTime.Now
                 .Locked = dr.Locked
                 .ParentFileIsLocked = dr.ParentFileIsLocked
-                .Type = CType(dr.Type, DocumentType)
+                .Type = CType(dr.Type, Enums.DocumentType)
                 .TemplateId = dr.TemplateId
                 .Summary = dr.Summary
                 .Number = dr.Number
@@ -502,7 +502,7 @@ Namespace Model.Providers.Database
             ObjectData.PublishedBy = dr.PublishedBy
             ObjectData.PublishedBy_Name = dr.PublishedBy_Name
             ObjectData.PublishedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
-            ObjectData.Type = CType(dr.Type, DocumentType)
+            ObjectData.Type = CType(dr.Type, Enums.DocumentType)
             ObjectData.TemplateId = dr.TemplateId
             ObjectData.Properties_LastEdited = dr.Properties_LastEdited
             ObjectData.Properties_LastEditedBy = dr.Properties_LastEditedBy

@@ -123,7 +123,7 @@ Partial Public Class Document
             .LastEditedBy_Name = CType(dr.LastEditedBy_Name, String)
             ' LastUsed is the moment the row was loaded, not a stored value.
             .LastUsed = CType(System.DateTime.Now, DateTime)
-            .Type = CType(dr.Type, DocumentType)
+            .Type = CType(dr.Type, Enums.DocumentType)
             .TemplateId = CType(dr.TemplateId, Integer)
             .Summary = CType(dr.Summary, String)
             .Number = CType(dr.Number, String)
@@ -244,7 +244,7 @@ Partial Public Class Document
             .PublishedBy = CType(dr.PublishedBy, Integer)
             .PublishedBy_Name = CType(dr.PublishedBy_Name, String)
             .PublishedBy_DisplayName = Model.Users.UserInformation.LoadById(Me.Provider, dr.PublishedBy, dr.PublishedBy_Name).DisplayName
-            .Type = CType(dr.Type, DocumentType)
+            .Type = CType(dr.Type, Enums.DocumentType)
             .TemplateId = CType(dr.TemplateId, Integer)
             .Properties_LastEdited = dr.Properties_LastEdited
             .Properties_LastEditedBy = dr.Properties_LastEditedBy
@@ -354,7 +354,7 @@ Partial Public Class Document
             .LastUsed = CType(System.DateTime.Now, DateTime)
             .Published = CType(dr.Published, DateTime)
             .PublishedBy = CType(dr.PublishedBy, Integer)
-            .Type = CType(dr.Type, DocumentType)
+            .Type = CType(dr.Type, Enums.DocumentType)
             .TemplateId = dr.TemplateId
             .Properties_LastEdited = dr.Properties_LastEdited
             .Properties_LastEditedBy = dr.Properties_LastEditedBy
@@ -455,7 +455,7 @@ Partial Public Class Document
             .LastEditedBy = CType(dr.LastEditedBy, Integer)
             .LastEditedBy_Name = CType(dr.LastEditedBy_Name, String)
             .LastUsed = CType(System.DateTime.Now, DateTime)
-            .Type = CType(dr.Type, DocumentType)
+            .Type = CType(dr.Type, Enums.DocumentType)
             .TemplateId = CType(dr.TemplateId, Integer)
             .Summary = dr.Summary
             .Number = dr.Number
@@ -498,7 +498,7 @@ Partial Public Class Document
             .IdentityValue = CType(dr.IdentityValue, String)
             .IsDailyMail = CType(dr.IsDailyMail, Boolean)
             .IdentityContactId = CType(dr.IdentityContactId, Nullable(Of Integer))
-            .DocumentDirection = CType(dr.DocumentDirection, DocumentDirection)
+            .DocumentDirection = CType(dr.DocumentDirection, Enums.DocumentDirection)
             .PublicAccess = CType(dr.PublicAccess, PublicAccess)
             .UseAsSource = CType(dr.UseAsSource, Boolean)
             .PACReferenceId = CType(dr.PACReferenceId, Nullable(Of Integer))

@@ -171,7 +171,7 @@ Partial Public Class Document : Inherits GartaNia.Fundamentals.Model.Providers.D
 
 		command.Parameters.Add("@DocumentVersionRefDocumentId", SqlDbType.Int).Value = checkInParameters.DocumentId
 		command.Parameters.Add("@DocumentVersionActive", SqlDbType.Bit).Value = checkInParameters.DocumentVersion.Active
-		command.Parameters.Add("@DocumentVersionPath", SqlDbType.NVarChar, 255).Value = [String].RemoveTrailingZero(checkInParameters.DocumentVersion.Path)
+		command.Parameters.Add("@DocumentVersionPath", SqlDbType.NVarChar, 255).Value = Global.GartaNia.Fundamentals.Functions.String.RemoveTrailingZero(checkInParameters.DocumentVersion.Path)
 		command.Parameters.Add("@DocumentVersionDescription", SqlDbType.NText).Value = checkInParameters.DocumentVersion.Description
 		command.Parameters.Add("@DocumentVersionDocumentStoreId", SqlDbType.Int).Value = checkInParameters.DocumentVersion.DocumentStoreId
 		command.Parameters.Add("@DocumentVersionCreated", SqlDbType.DateTime).Value = checkInParameters.DocumentVersion.Created
@@ -193,12 +193,12 @@ Partial Public Class Document : Inherits GartaNia.Fundamentals.Model.Providers.D
 		command.Parameters.Add("@UpdateOffline", SqlDbType.Bit).Value = checkInParameters.DocumentVersion IsNot Nothing AndAlso checkInParameters.DocumentVersion.MinorVersion = 0 AndAlso checkInParameters.DocumentVersion.MajorVersion = 0
 		command.Parameters.Add("@DocumentVersionMajorVersionFrom", SqlDbType.Int).Value = checkInParameters.DocumentVersion.MajorVersion
 		command.Parameters.Add("@DocumentVersionMinorVersionFrom", SqlDbType.Int).Value = checkInParameters.DocumentVersion.MinorVersion
-		command.Parameters.Add("@DocumentVersionPathToPdf", SqlDbType.NVarChar, 255).Value = [String].RemoveTrailingZero(checkInParameters.DocumentVersion.PathToPdf)
-		command.Parameters.Add("@DocumentVersionPathToPdfA", SqlDbType.NVarChar, 255).Value = [String].RemoveTrailingZero(checkInParameters.DocumentVersion.PathToPdfA)
+		command.Parameters.Add("@DocumentVersionPathToPdf", SqlDbType.NVarChar, 255).Value = Global.GartaNia.Fundamentals.Functions.String.RemoveTrailingZero(checkInParameters.DocumentVersion.PathToPdf)
+		command.Parameters.Add("@DocumentVersionPathToPdfA", SqlDbType.NVarChar, 255).Value = Global.GartaNia.Fundamentals.Functions.String.RemoveTrailingZero(checkInParameters.DocumentVersion.PathToPdfA)
 		' ActionId is converted to its integer value for the Int parameter.
 		command.Parameters.Add("@ActionId", SqlDbType.Int).Value = CInt(checkInParameters.DocumentVersion.ActionId)
 		command.Parameters.Add("@BaseId", SqlDbType.NVarChar, 255).Value = checkInParameters.DocumentVersion.BaseId
-		command.Parameters.Add("@DocumentVersionPathToThumbnail", SqlDbType.NVarChar, 255).Value = [String].RemoveTrailingZero(checkInParameters.PathToThumbnail)
+		command.Parameters.Add("@DocumentVersionPathToThumbnail", SqlDbType.NVarChar, 255).Value = Global.GartaNia.Fundamentals.Functions.String.RemoveTrailingZero(checkInParameters.PathToThumbnail)
 
 		' The new version id comes back through the procedure's return value.
 		command.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue

@@ -127,7 +127,7 @@ Partial Public Class Document
 
       Dim exeption As New Exception(message, ex)
       ' The logged text carries the ids, both paths and the full exception with its stack trace.
-      Log.LogException.LogFromService(DatabaseProvider, message & vbCrLf & ex.ToString, GartaNia.Fundamentals.Model.Log.ExceptionType.Server)
+      GartaNia.Fundamentals.Model.Log.LogException.LogFromService(DatabaseProvider, message & vbCrLf & ex.ToString, GartaNia.Fundamentals.Model.Log.ExceptionType.Server)
 
       ' A bare Throw rethrows the original exception with its stack trace, so the caller sees the
       ' database error itself.
@@ -177,7 +177,7 @@ Partial Public Class Document
       message = String.Format("MakeThumbnailDefault: documentId - {0}, pageNumber - {1}", documentId.ToString(), pageNumber.ToString())
 
       Dim exeption As New Exception(message, ex)
-      Log.LogException.LogFromService(DatabaseProvider, message & vbCrLf & ex.ToString, GartaNia.Fundamentals.Model.Log.ExceptionType.Server)
+      GartaNia.Fundamentals.Model.Log.LogException.LogFromService(DatabaseProvider, message & vbCrLf & ex.ToString, GartaNia.Fundamentals.Model.Log.ExceptionType.Server)
 
       Throw
     Finally

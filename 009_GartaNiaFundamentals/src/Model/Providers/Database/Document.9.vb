@@ -50,7 +50,7 @@ Partial Public Class Document
         ObjectData.LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
         ' LastUsed is the local time of this load, not a value read from the database.
         ObjectData.LastUsed = DateTime.Now
-        ObjectData.Type = CType(dr.Type, DocumentType)
+        ObjectData.Type = CType(dr.Type, Enums.DocumentType)
         ObjectData.TemplateId = dr.TemplateId
         ObjectData.Summary = dr.Summary
         ObjectData.Number = dr.Number
@@ -136,7 +136,7 @@ Partial Public Class Document
         ObjectData.LastEditedBy_Name = dr.LastEditedBy_Name
         ObjectData.LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
         ObjectData.LastUsed = DateTime.Now
-        ObjectData.Type = CType(dr.Type, DocumentType)
+        ObjectData.Type = CType(dr.Type, Enums.DocumentType)
         ObjectData.TemplateId = dr.TemplateId
         ObjectData.Summary = dr.Summary
         ObjectData.Number = dr.Number
@@ -523,7 +523,7 @@ Partial Public Class Document
         ObjectData.Extension = dr.Extension
         ObjectData.CustomData = dr.CustomData
         ObjectData.LastUsed = DateTime.Now
-        ObjectData.Type = CType(dr.Type, DocumentType)
+        ObjectData.Type = CType(dr.Type, Enums.DocumentType)
         ObjectData.TemplateId = dr.TemplateId
         ObjectData.Link = dr.Link
         ' The stored integer is cast without validation, just like NodeType and DocumentType.

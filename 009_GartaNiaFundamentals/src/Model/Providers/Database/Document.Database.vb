@@ -41,7 +41,7 @@ Namespace Model.Providers.Database
             ' twice gives two different times.
             ObjectData.LastUsed = Date.Now
 
-            ObjectData.Type = CType(dr.Type, DocumentType)
+            ObjectData.Type = CType(dr.Type, Enums.DocumentType)
             ObjectData.TemplateId = dr.TemplateId
             ObjectData.Summary = dr.Summary
             ObjectData.Number = dr.Number
@@ -113,7 +113,7 @@ Namespace Model.Providers.Database
                     GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
                 .LastUsed = Date.Now
 
-                .Type = CType(dr.Type, DocumentType)
+                .Type = CType(dr.Type, Enums.DocumentType)
                 .TemplateId = dr.TemplateId
                 .Summary = dr.Summary
                 .Number = dr.Number
@@ -208,7 +208,7 @@ Namespace Model.Providers.Database
                 .LastEditedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.LastEditedBy, dr.LastEditedBy_Name).DisplayName
                 .LastUsed = Date.Now
 
-                .Type = CType(dr.Type, DocumentType)
+                .Type = CType(dr.Type, Enums.DocumentType)
                 .TemplateId = dr.TemplateId
                 .Summary = dr.Summary
                 .Number = dr.Number

@@ -34,15 +34,15 @@ Namespace Model.Providers.Database
 		''' per folder type.
 		''' </summary>
 		Public Overrides Function LoadFolders() As GartaNiaDictionary(Of GartaNia.Fundamentals.Model.Notification.DocumentFlowFolder.FolderTypes, GartaNia.Fundamentals.Model.Notification.DocumentFlowFolder)
-			Dim objectDataList As New GartaNiaDictionary(Of Notification.DocumentFlowFolder.FolderTypes, Notification.DocumentFlowFolder)
-			Dim objectData As Notification.DocumentFlowFolder
+			Dim objectDataList As New GartaNiaDictionary(Of GartaNia.Fundamentals.Model.Notification.DocumentFlowFolder.FolderTypes, GartaNia.Fundamentals.Model.Notification.DocumentFlowFolder)
+			Dim objectData As GartaNia.Fundamentals.Model.Notification.DocumentFlowFolder
 			Dim dr As DocumentFlowFolder_LoadFolders
 
 			Try
 				dr = New DocumentFlowFolder_LoadFolders(DocumentFlowFolder_LoadFolders_DR())
 
 				While (dr.Read)
-					objectData = New Notification.DocumentFlowFolder(DatabaseProvider)
+					objectData = New GartaNia.Fundamentals.Model.Notification.DocumentFlowFolder(DatabaseProvider)
 					objectData.FolderType = dr.FolderType
 					objectData.DocumentFlowCount = dr.Count
 					objectData.OverDue = dr.OverDue
@@ -64,15 +64,15 @@ Namespace Model.Providers.Database
 		''' when no row comes back.
 		''' </summary>
 		Public Overrides Function LoadByType(ByVal documentFlowFolderType As Model.Notification.DocumentFlowFolder.FolderTypes) As Model.Notification.DocumentFlowFolder
-			Dim objectDataList As New GartaNiaObjectList(Of Notification.DocumentFlowFolder)
-			Dim objectData As Notification.DocumentFlowFolder
+			Dim objectDataList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Notification.DocumentFlowFolder)
+			Dim objectData As GartaNia.Fundamentals.Model.Notification.DocumentFlowFolder
 			Dim dr As DocumentFlowFolder_LoadFolders
 
 			Try
 				dr = New DocumentFlowFolder_LoadFolders(DocumentFlowFolder_LoadFolders_DR(documentFlowFolderType))
 
 				While (dr.Read)
-					objectData = New Notification.DocumentFlowFolder(DatabaseProvider)
+					objectData = New GartaNia.Fundamentals.Model.Notification.DocumentFlowFolder(DatabaseProvider)
 					objectData.FolderType = dr.FolderType
 					objectData.DocumentFlowCount = dr.Count
 					objectData.OverDue = dr.OverDue

@@ -206,7 +206,7 @@ Namespace Model.Providers.Database
         ''' </summary>
         Public Overrides Function LoadMyOpenFiles(ByVal numberOfFiles As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Nodes.NodeBase)
             Dim objectList As New GartaNiaObjectList(Of Nodes.NodeBase)
-            Dim objectData As Nodes.File
+            Dim objectData As GartaNia.Fundamentals.Model.Nodes.File
             ' Starting at Nothing lets the Finally block skip Close when opening the reader throws
             ' before dr is assigned.
             Dim dr As File_LoadMyOpenFiles = Nothing
@@ -215,7 +215,7 @@ Namespace Model.Providers.Database
                 dr = New File_LoadMyOpenFiles(File_LoadMyOpenFiles_DR(numberOfFiles))
 
                 Do While dr.Read()
-                    objectData = New Nodes.File(DatabaseProvider)
+                    objectData = New GartaNia.Fundamentals.Model.Nodes.File(DatabaseProvider)
                     FillProperties(objectData, dr)
                     objectList.Add(objectData)
                 Loop
@@ -293,14 +293,14 @@ Namespace Model.Providers.Database
 #Region "Load Others Open Files"
         Public Overrides Function LoadOthersOpenFiles() As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Nodes.NodeBase)
             Dim objectList As New GartaNiaObjectList(Of Nodes.NodeBase)
-            Dim objectData As Nodes.File
+            Dim objectData As GartaNia.Fundamentals.Model.Nodes.File
             Dim dr As File_LoadOthersOpenFiles = Nothing
 
             Try
                 dr = New File_LoadOthersOpenFiles(File_LoadOthersOpenFiles_DR())
 
                 Do While dr.Read()
-                    objectData = New Nodes.File(DatabaseProvider)
+                    objectData = New GartaNia.Fundamentals.Model.Nodes.File(DatabaseProvider)
                     FillProperties(objectData, dr)
                     objectList.Add(objectData)
                 Loop
@@ -374,14 +374,14 @@ Namespace Model.Providers.Database
         ''' </summary>
         Public Overrides Function LoadFilesByOrganizationalUnit(groupId As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Nodes.NodeBase)
             Dim objectList As New GartaNiaObjectList(Of Nodes.NodeBase)
-            Dim objectData As Nodes.File
+            Dim objectData As GartaNia.Fundamentals.Model.Nodes.File
             Dim dr As File_LoadFilesByOrganizationalUnit = Nothing
 
             Try
                 dr = New File_LoadFilesByOrganizationalUnit(File_LoadFilesByOrganizationalUnit_DR(groupId))
 
                 Do While dr.Read()
-                    objectData = New Nodes.File(DatabaseProvider)
+                    objectData = New GartaNia.Fundamentals.Model.Nodes.File(DatabaseProvider)
                     FillProperties(objectData, dr)
                     objectList.Add(objectData)
                 Loop
@@ -453,14 +453,14 @@ Namespace Model.Providers.Database
         ''' </summary>
         Public Overrides Function LoadDepartmentFiles(numberOfFiles As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Nodes.NodeBase)
             Dim objectList As New GartaNiaObjectList(Of Nodes.NodeBase)
-            Dim objectData As Nodes.File
+            Dim objectData As GartaNia.Fundamentals.Model.Nodes.File
             Dim dr As File_LoadDepartmentFiles = Nothing
 
             Try
                 dr = New File_LoadDepartmentFiles(File_LoadDepartmentFiles_DR(numberOfFiles))
 
                 Do While dr.Read()
-                    objectData = New Nodes.File(DatabaseProvider)
+                    objectData = New GartaNia.Fundamentals.Model.Nodes.File(DatabaseProvider)
                     FillProperties(objectData, dr)
                     objectList.Add(objectData)
                 Loop
@@ -664,7 +664,7 @@ Namespace Model.Providers.Database
                 Do While dr.Read()
                     ' Only Id and PublicAccessStatus are filled in. The returned notes are partial
                     ' objects, not fully loaded notes.
-                    objectData = Note.Create(Me.Provider)
+                    objectData = Global.GartaNia.Fundamentals.Model.Note.Create(Me.Provider)
                     objectData.Id = dr.NoteId
                     objectData.PublicAccessStatus = dr.PublicAccessStatus
                     objectList.Add(objectData)
@@ -746,7 +746,7 @@ Namespace Model.Providers.Database
                         ' A view-properties log entry is written only when a file was found and
                         ' the caller did not pass logViewProperties = False.
                         If logViewProperties Then
-                            LogEntry.Log(DatabaseProvider, objectData.Id, TableId.File, DatabaseProvider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.ViewProperties, "", "", 0)
+                            GartaNia.Fundamentals.Model.Log.LogEntry.Log(DatabaseProvider, objectData.Id, TableId.File, DatabaseProvider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.ViewProperties, "", "", 0)
                         End If
                     End If
                 End If

@@ -149,7 +149,7 @@ Namespace Model.Providers.Database
                                         dr.Close()
                                 End If
                                 ' Output parameters are filled only once the data reader is
-                                ' closed, so this read must stay after dr.Close. Convert.ToBoolean
+                                ' closed, so this read must stay after dr.Close. System.Convert.ToBoolean
                                 ' throws on DBNull, so File_GetFilesByNumber must always assign
                                 ' @Output.
                                 isExists = System.Convert.ToBoolean(sqlCommand.Parameters("@Output").Value)
@@ -221,7 +221,7 @@ Namespace Model.Providers.Database
                                                 ' request and only after the row has been read, so a
                                                 ' failed or empty lookup never logs a view.
                                                 If logAction Then
-                                                        LogEntry.Log(DatabaseProvider, objectData.Id, TableId.File_, DatabaseProvider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.ViewProperties)
+                                                        GartaNia.Fundamentals.Model.Log.LogEntry.Log(DatabaseProvider, objectData.Id, TableId.File_, DatabaseProvider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.ViewProperties)
                                                 End If
                                         End If
 
@@ -534,10 +534,10 @@ Namespace Model.Providers.Database
                         Dim logEntryData As String = String.Empty
                         If provider Is Nothing Then
                                 If logLabel = "" Then logLabel = Label.GetLabel("@General_Location")
-                                logEntryData = LogEntry.GetLogEntryDataString(logLabel, DeleteWrongCharacters(oldFileLocation), DeleteWrongCharacters(newFileLocation))
+                                logEntryData = GartaNia.Fundamentals.Model.Log.LogEntry.GetLogEntryDataString(logLabel, DeleteWrongCharacters(oldFileLocation), DeleteWrongCharacters(newFileLocation))
                         Else
                                 If logLabel = "" Then logLabel = Label.GetLabel("@General_Location", provider)
-                                logEntryData = LogEntry.GetLogEntryDataString(logLabel, DeleteWrongCharacters(oldFileLocation), DeleteWrongCharacters(newFileLocation))
+                                logEntryData = GartaNia.Fundamentals.Model.Log.LogEntry.GetLogEntryDataString(logLabel, DeleteWrongCharacters(oldFileLocation), DeleteWrongCharacters(newFileLocation))
                         End If
                         Return logEntryData
                 End Function
@@ -582,7 +582,7 @@ Namespace Model.Providers.Database
                                 logEntryData += GetMoveLogString(oldLocation, newLocation, DatabaseProvider, "Location")
                         End If
 
-                        LogEntry.Log(DatabaseProvider, moveFileId, TableId.File_, DatabaseProvider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.Move, , logEntryData)
+                        GartaNia.Fundamentals.Model.Log.LogEntry.Log(DatabaseProvider, moveFileId, TableId.File_, DatabaseProvider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.Move, , logEntryData)
                 End Sub
 
 

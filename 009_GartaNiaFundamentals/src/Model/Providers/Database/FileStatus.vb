@@ -273,7 +273,7 @@ Namespace Model.Providers.Database
                                 UserGroupCache = DatabaseProvider.User.GetUserSubGroups(DatabaseProvider.UserId)
                             End If
 
-                            ce = ConditionEvaluator.Create(DatabaseProvider, file, Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.GetLocalOffsetHoursSummer(), Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.GetLocalOffsetHoursWinter(), Nothing, Fundamentals.Model.FileStatus.GetProjectAvailabelSystemFieldList(), Fundamentals.Model.FileStatus.GetAvailabelBaseFieldTypeList(), Nothing)
+                            ce = ConditionEvaluator.Create(DatabaseProvider, file, Global.GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.GetLocalOffsetHoursSummer(), Global.GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.GetLocalOffsetHoursWinter(), Nothing, Fundamentals.Model.FileStatus.GetProjectAvailabelSystemFieldList(), Fundamentals.Model.FileStatus.GetAvailabelBaseFieldTypeList(), Nothing)
                             ' The evaluator gets the shared group list itself, not a copy made
                             ' here.
                             ce.UserGroupCache = UserGroupCache

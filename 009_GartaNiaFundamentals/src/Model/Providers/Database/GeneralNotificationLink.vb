@@ -28,14 +28,14 @@ Namespace Model.Providers.Database
         ''' </summary>
         Public Overrides Function LoadById(GeneralNotificationLinkId As Integer) As GartaNia.Fundamentals.Model.Notification.GeneralNotificationLink
             Dim checkData As GeneralNotificationLinkLoadById = Nothing
-            Dim oObject As Notification.GeneralNotificationLink = Nothing
+            Dim oObject As GartaNia.Fundamentals.Model.Notification.GeneralNotificationLink = Nothing
 
             Try
                 checkData = New GeneralNotificationLinkLoadById(GeneralNotificationLinkLoadById_DR(GeneralNotificationLinkId))
 
                 If checkData.Read Then
 
-                    oObject = New Notification.GeneralNotificationLink(DatabaseProvider)
+                    oObject = New GartaNia.Fundamentals.Model.Notification.GeneralNotificationLink(DatabaseProvider)
                     FillProperties(oObject, checkData)
 
                 End If

@@ -27,14 +27,14 @@ Namespace Model.Providers.Database
         ''' </summary>
         Public Overrides Function LoadById(GeneralNotificationTypeId As Integer) As GartaNia.Fundamentals.Model.Notification.GeneralNotificationType
             Dim checkData As GeneralNotificationTypeLoadById = Nothing
-            Dim oObject As Notification.GeneralNotificationType = Nothing
+            Dim oObject As GartaNia.Fundamentals.Model.Notification.GeneralNotificationType = Nothing
 
             Try
                 checkData = New GeneralNotificationTypeLoadById(GeneralNotificationTypeLoadById_DR(GeneralNotificationTypeId))
 
                 If checkData.Read Then
 
-                    oObject = New Notification.GeneralNotificationType(DatabaseProvider)
+                    oObject = New GartaNia.Fundamentals.Model.Notification.GeneralNotificationType(DatabaseProvider)
 
                     FillProperties(oObject, checkData)
 
@@ -73,16 +73,16 @@ Namespace Model.Providers.Database
         ''' no two list entries share an instance.
         ''' </summary>
         Public Overrides Function LoadAll() As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Notification.GeneralNotificationType)
-            Dim classList As New GartaNiaObjectList(Of Notification.GeneralNotificationType)
+            Dim classList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Notification.GeneralNotificationType)
             Dim checkData As GeneralNotificationTypeLoadAll = Nothing
-            Dim oObject As Notification.GeneralNotificationType = Nothing
+            Dim oObject As GartaNia.Fundamentals.Model.Notification.GeneralNotificationType = Nothing
 
             Try
                 checkData = New GeneralNotificationTypeLoadAll(GeneralNotificationTypeLoadAll_DR)
 
                 While checkData.Read
 
-                    oObject = New Notification.GeneralNotificationType(DatabaseProvider)
+                    oObject = New GartaNia.Fundamentals.Model.Notification.GeneralNotificationType(DatabaseProvider)
 
                     FillProperties(oObject, checkData)
                     classList.Add(oObject)

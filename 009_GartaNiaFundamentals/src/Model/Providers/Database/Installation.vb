@@ -33,7 +33,7 @@ Namespace Model.Providers.Database
         ''' </summary>
         Public Overrides Function LoadByCustomerId(customerId As Integer) As GartaNiaObjectList(Of Fundamentals.Model.LicenseManager.Installation)
 
-            Dim objects As GartaNiaObjectList(Of LicenseManager.Installation) = New GartaNiaObjectList(Of LicenseManager.Installation)
+            Dim objects As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.Installation) = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.Installation)
 
             Dim dr As InstallationLoadByCustomerId
 
@@ -45,7 +45,7 @@ Namespace Model.Providers.Database
 
                 While dr.Read()
 
-                    Dim ObjectData As LicenseManager.Installation = New LicenseManager.Installation(DatabaseProvider)
+                    Dim ObjectData As GartaNia.Fundamentals.Model.LicenseManager.Installation = New GartaNia.Fundamentals.Model.LicenseManager.Installation(DatabaseProvider)
                     FillProperties(ObjectData, dr)
 
                     objects.Add(ObjectData)
@@ -238,7 +238,7 @@ Namespace Model.Providers.Database
         ''' </summary>
         Public Overrides Function LoadById(installationId As Integer) As GartaNia.Fundamentals.Model.LicenseManager.Installation
 
-            Dim ObjectData As LicenseManager.Installation
+            Dim ObjectData As GartaNia.Fundamentals.Model.LicenseManager.Installation
 
             Dim dr As InstallationLoadById
 
@@ -248,7 +248,7 @@ Namespace Model.Providers.Database
 
                 If dr.Read() Then
 
-                    ObjectData = New LicenseManager.Installation(DatabaseProvider)
+                    ObjectData = New GartaNia.Fundamentals.Model.LicenseManager.Installation(DatabaseProvider)
 
                     FillProperties(ObjectData, dr)
 
@@ -573,7 +573,7 @@ Namespace Model.Providers.Database
         ''' </summary>
         Public Overrides Sub RefreshLicenseKey(installationId As Integer)
 
-            Dim Installation As LicenseManager.Installation = DatabaseProvider.Installation.LoadById(installationId)
+            Dim Installation As GartaNia.Fundamentals.Model.LicenseManager.Installation = DatabaseProvider.Installation.LoadById(installationId)
 
             ' Save encrypts GetLicenseKeyXML itself, so this assignment also leaves the in-memory
             ' object holding the same key that gets stored.
@@ -708,7 +708,7 @@ Namespace Model.Providers.Database
 
             ' This instance is what is returned when no row matches, so callers have to inspect
             ' its properties to see whether anything was found.
-            Dim ObjectData As LicenseManager.Installation = New LicenseManager.Installation(DatabaseProvider)
+            Dim ObjectData As GartaNia.Fundamentals.Model.LicenseManager.Installation = New GartaNia.Fundamentals.Model.LicenseManager.Installation(DatabaseProvider)
 
             Dim dr As InstallationLoadByCustomer
 
@@ -720,7 +720,7 @@ Namespace Model.Providers.Database
 
                     ' A matching row replaces the empty instance with a fresh one before filling
                     ' it.
-                    ObjectData = New LicenseManager.Installation(DatabaseProvider)
+                    ObjectData = New GartaNia.Fundamentals.Model.LicenseManager.Installation(DatabaseProvider)
 
                     FillProperties(ObjectData, dr)
 

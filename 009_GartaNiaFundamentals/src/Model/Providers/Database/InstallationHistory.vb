@@ -26,7 +26,7 @@ Namespace Model.Providers.Database
         ''' </summary>
         Public Overrides Function LoadByInstallationId(installationId As Integer) As GartaNiaObjectList(Of Model.LicenseManager.InstallationHistory)
 
-            Dim objects As GartaNiaObjectList(Of LicenseManager.InstallationHistory) = New GartaNiaObjectList(Of LicenseManager.InstallationHistory)
+            Dim objects As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.InstallationHistory) = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.InstallationHistory)
 
             Dim dr As InstallationHistoryLoadByInstallationId
 
@@ -38,7 +38,7 @@ Namespace Model.Providers.Database
 
                 While dr.Read()
 
-                    Dim ObjectData As LicenseManager.InstallationHistory = New LicenseManager.InstallationHistory(DatabaseProvider)
+                    Dim ObjectData As GartaNia.Fundamentals.Model.LicenseManager.InstallationHistory = New GartaNia.Fundamentals.Model.LicenseManager.InstallationHistory(DatabaseProvider)
                     FillProperties(ObjectData, dr)
 
                     objects.Add(ObjectData)

@@ -31,7 +31,7 @@ Public Class License
 	Public Overrides Sub Delete(ByVal licenseId As Integer)
 		' The licence is read before deletion because its Active flag and InstallationId are
 		' needed for the key refresh, and the row no longer exists afterwards.
-		Dim license As LicenseManager.License = LoadById(licenseId)
+		Dim license As GartaNia.Fundamentals.Model.LicenseManager.License = LoadById(licenseId)
 		Dim isActive As Boolean = license.Active
 		Dim currentInstallationId As Integer = license.InstallationId
 
@@ -106,7 +106,7 @@ Public Class License
 	''' </summary>
 	Public Overrides Function LoadById(ByVal licenseId As Integer) As GartaNia.Fundamentals.Model.LicenseManager.License
 
-		Dim objectData As LicenseManager.License
+		Dim objectData As GartaNia.Fundamentals.Model.LicenseManager.License
 		Dim dr As LicenseLoadById
 		Try
 			' The reader was opened with CloseConnection, so closing the wrapper in the Finally
@@ -115,7 +115,7 @@ Public Class License
 
 			If (dr.Read()) Then
 
-				objectData = New LicenseManager.License(DatabaseProvider)
+				objectData = New GartaNia.Fundamentals.Model.LicenseManager.License(DatabaseProvider)
 				FillProperties(objectData, dr)
 
 			End If
@@ -177,14 +177,14 @@ Public Class License
 	''' </summary>
 	Public Overrides Function LoadByInstallationId(ByVal installationId As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.License)
 
-		Dim result As GartaNiaObjectList(Of LicenseManager.License) = New GartaNiaObjectList(Of LicenseManager.License)()
-		Dim objectData As LicenseManager.License
+		Dim result As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.License) = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.License)()
+		Dim objectData As GartaNia.Fundamentals.Model.LicenseManager.License
 		Dim dr As LicenseLoadByInstallationId
 
 		Try
 			dr = New LicenseLoadByInstallationId(LicenseLoadByInstallationId_DR(installationId))
 			While (dr.Read())
-				objectData = New LicenseManager.License(DatabaseProvider)
+				objectData = New GartaNia.Fundamentals.Model.LicenseManager.License(DatabaseProvider)
 				FillProperties(objectData, dr)
 				result.Add(objectData)
 			End While

@@ -27,7 +27,7 @@ Public Class LicenseLanguage
 	''' installation's key is refreshed.
 	''' </summary>
 	Public Overrides Sub Delete(ByVal licenseId As Integer, ByVal language As Languages)
-		Dim licenseLanguage As LicenseManager.LicenseLanguage = DatabaseProvider.LicenseLanguage.LoadByLicenseIdLanguage(licenseId, language)
+		Dim licenseLanguage As GartaNia.Fundamentals.Model.LicenseManager.LicenseLanguage = DatabaseProvider.LicenseLanguage.LoadByLicenseIdLanguage(licenseId, language)
 
 		Dim conn As SqlConnection = New SqlConnection(DatabaseProvider.ConnectionString)
 		Dim cmd As SqlCommand = New SqlCommand("LicenseLanguage_Delete", conn)
@@ -40,7 +40,7 @@ Public Class LicenseLanguage
 		cmd.ExecuteNonQuery()
 		conn.Close()
 
-		Dim license As LicenseManager.License = DatabaseProvider.License.LoadById(licenseId)
+		Dim license As GartaNia.Fundamentals.Model.LicenseManager.License = DatabaseProvider.License.LoadById(licenseId)
 		Dim isActive As Boolean = license.Active
 		Dim installationId As Integer = license.InstallationId
 		If isActive Then DatabaseProvider.Installation.RefreshLicenseKey(installationId)
@@ -66,7 +66,7 @@ Public Class LicenseLanguage
 	''' </summary>
 	Public Overrides Function LoadByLicenseIdLanguage(ByVal licenseId As Integer, ByVal language As Languages) As GartaNia.Fundamentals.Model.LicenseManager.LicenseLanguage
 
-		Dim objectData As LicenseManager.LicenseLanguage
+		Dim objectData As GartaNia.Fundamentals.Model.LicenseManager.LicenseLanguage
 		Dim dr As LicenseLanguageLoadByLicenseIdLanguage
 
 		Try
@@ -74,7 +74,7 @@ Public Class LicenseLanguage
 			dr = New LicenseLanguageLoadByLicenseIdLanguage(LicenseLanguageLoadByLicenseIdLanguage_DR(licenseId, language))
 			If (dr.Read()) Then
 
-				objectData = New LicenseManager.LicenseLanguage(DatabaseProvider)
+				objectData = New GartaNia.Fundamentals.Model.LicenseManager.LicenseLanguage(DatabaseProvider)
 				FillProperties(objectData, dr)
 
 			End If
@@ -113,13 +113,13 @@ Public Class LicenseLanguage
 	''' </summary>
 	Public Overrides Function LoadByLicenseId(ByVal licenseId As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.LicenseLanguage)
 
-		Dim result As GartaNiaObjectList(Of LicenseManager.LicenseLanguage) = New GartaNiaObjectList(Of LicenseManager.LicenseLanguage)()
-		Dim objectData As LicenseManager.LicenseLanguage
+		Dim result As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.LicenseLanguage) = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.LicenseLanguage)()
+		Dim objectData As GartaNia.Fundamentals.Model.LicenseManager.LicenseLanguage
 		Dim dr As LicenseLanguageLoadByLicenseId
 		Try
 			dr = New LicenseLanguageLoadByLicenseId(LicenseLanguageLoadByLicenseId_DR(licenseId))
 			While (dr.Read())
-				objectData = New LicenseManager.LicenseLanguage(DatabaseProvider)
+				objectData = New GartaNia.Fundamentals.Model.LicenseManager.LicenseLanguage(DatabaseProvider)
 				FillProperties(objectData, dr)
 				result.Add(objectData)
 			End While
@@ -174,7 +174,7 @@ Public Class LicenseLanguage
 			conn.Open()
 			cmd.ExecuteNonQuery()
 
-			Dim license As LicenseManager.License = DatabaseProvider.License.LoadById(licenseLanguage.LicenseId)
+			Dim license As GartaNia.Fundamentals.Model.LicenseManager.License = DatabaseProvider.License.LoadById(licenseLanguage.LicenseId)
 			If license.Active Then DatabaseProvider.Installation.RefreshLicenseKey(license.InstallationId)
 		Finally
 			conn.Close()
@@ -190,7 +190,7 @@ Public Class LicenseLanguage
 
 		If Not (licenseLanguageList Is Nothing OrElse licenseLanguageList.Count = 0) Then
 
-			For Each licenseLanguage As LicenseManager.LicenseLanguage In licenseLanguageList
+			For Each licenseLanguage As GartaNia.Fundamentals.Model.LicenseManager.LicenseLanguage In licenseLanguageList
 				Save(licenseLanguage)
 			Next
 

@@ -26,7 +26,7 @@ Namespace Model.Providers.Database
             ' afterwards to find the license whose key must be refreshed, and the row no longer
             ' exists once the procedure has run. The id must refer to an existing row, since
             ' LoadById returns Nothing when no row matches.
-            Dim licenseModule As LicenseManager.LicenseModule = DatabaseProvider.LicenseModule.LoadById(licenseModuleId)
+            Dim licenseModule As GartaNia.Fundamentals.Model.LicenseManager.LicenseModule = DatabaseProvider.LicenseModule.LoadById(licenseModuleId)
             Dim connection As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
             Dim command As New SqlClient.SqlCommand("LicenseModule_Delete", connection)
             command.Parameters.Add("@LicenseModuleId", System.Data.SqlDbType.Int).Value = licenseModuleId
@@ -49,12 +49,12 @@ Namespace Model.Providers.Database
         ''' the reader and its connection even if mapping throws.
         ''' </summary>
         Public Overrides Function LoadById(ByVal licenseModuleId As Integer) As GartaNia.Fundamentals.Model.LicenseManager.LicenseModule
-            Dim licenseModule As LicenseManager.LicenseModule = Nothing
+            Dim licenseModule As GartaNia.Fundamentals.Model.LicenseManager.LicenseModule = Nothing
             Dim dr As LicenseModuleLoadById = Nothing
             Try
                 dr = New LicenseModuleLoadById(LicenseModuleLoadById_DR(licenseModuleId))
                 If dr.Read Then
-                    licenseModule = New LicenseManager.LicenseModule(DatabaseProvider)
+                    licenseModule = New GartaNia.Fundamentals.Model.LicenseManager.LicenseModule(DatabaseProvider)
                     FillProperties(licenseModule, dr)
                 End If
             Finally
@@ -97,12 +97,12 @@ Namespace Model.Providers.Database
         ''' Returns an empty list, never Nothing, when the license has no modules.
         ''' </summary>
         Public Overrides Function LoadByLicenseId(licenseId As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.LicenseModule)
-            Dim licmodList As New GartaNiaObjectList(Of LicenseManager.LicenseModule)
+            Dim licmodList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.LicenseModule)
             Dim dr As LicenseModuleLoadByLicenseId = Nothing
             Try
                 dr = New LicenseModuleLoadByLicenseId(LicenseModuleLoadByLicenseId_DR(licenseId))
                 While dr.Read()
-                    Dim licenseModule As New LicenseManager.LicenseModule(DatabaseProvider)
+                    Dim licenseModule As New GartaNia.Fundamentals.Model.LicenseManager.LicenseModule(DatabaseProvider)
                     FillProperties(licenseModule, dr)
                     licmodList.Add(licenseModule)
                 End While
@@ -164,9 +164,9 @@ Namespace Model.Providers.Database
                 ' description come from the License helpers, and the Name and Description columns
                 ' are ignored. Enum.IsDefined is given an Integer here, so this relies on
                 ' LicenseType having Integer as its underlying type.
-                If [Enum].IsDefined(GetType(License.LicenseType), dr.ID) Then
-                    .Name = GartaNia.Fundamentals.Model.License.License.GetLicenseTypeName(CType(dr.ID, License.LicenseType), False)
-                    .Description = GartaNia.Fundamentals.Model.License.License.GetLicenseTypeDescription(CType(dr.ID, License.LicenseType), False)
+                If [Enum].IsDefined(GetType(GartaNia.Fundamentals.Model.License.LicenseType), dr.ID) Then
+                    .Name = GartaNia.Fundamentals.Model.License.License.GetLicenseTypeName(CType(dr.ID, GartaNia.Fundamentals.Model.License.LicenseType), False)
+                    .Description = GartaNia.Fundamentals.Model.License.License.GetLicenseTypeDescription(CType(dr.ID, GartaNia.Fundamentals.Model.License.LicenseType), False)
                 Else
                     .Name = dr.Name
                     .Description = dr.Description
@@ -191,12 +191,12 @@ Namespace Model.Providers.Database
         ''' if several come back.
         ''' </summary>
         Public Overrides Function LoadByLicenseIdModuleId(licenseId As Integer, moduleId As Integer) As GartaNia.Fundamentals.Model.LicenseManager.LicenseModule
-            Dim licMod As LicenseManager.LicenseModule = Nothing
+            Dim licMod As GartaNia.Fundamentals.Model.LicenseManager.LicenseModule = Nothing
             Dim dr As LicenseModuleLoadByLicenseIdModuleId = Nothing
             Try
                 dr = New LicenseModuleLoadByLicenseIdModuleId(LicenseModuleLoadByLicenseIdModuleId_DR(licenseId, moduleId))
                 If dr.Read Then
-                    licMod = New LicenseManager.LicenseModule(DatabaseProvider)
+                    licMod = New GartaNia.Fundamentals.Model.LicenseManager.LicenseModule(DatabaseProvider)
                     FillProperties(licMod, dr)
                 End If
             Finally
@@ -282,7 +282,7 @@ Namespace Model.Providers.Database
             ' active license has its key refreshed once per module, and an exception stops the
             ' loop with the earlier items already saved.
             If licenseModuleList Is Nothing OrElse licenseModuleList.Count = 0 Then Return
-            For Each licenseModule As LicenseManager.LicenseModule In licenseModuleList
+            For Each licenseModule As GartaNia.Fundamentals.Model.LicenseManager.LicenseModule In licenseModuleList
                 Save(licenseModule)
             Next
         End Sub 'SaveList

@@ -26,8 +26,8 @@ Namespace Model.Providers.Database
 
 #Region " Methods "
         Public Overrides Function Save(ByVal logException As Model.Log.LogException) As Integer
-            Dim oDB As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
-            Dim oCmd As New SqlClient.SqlCommand("LogException_Save", oDB)
+            Dim oDB As New Microsoft.Data.SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
+            Dim oCmd As New Microsoft.Data.SqlClient.SqlCommand("LogException_Save", oDB)
             With oCmd.Parameters
                 .Add("@exceptionType", SqlDbType.Int).Value = CInt(logException.ExceptionType)
                 .Add("@exceptionString", SqlDbType.NVarChar, 2970).Value = logException.ExceptionString
@@ -81,9 +81,9 @@ Namespace Model.Providers.Database
             Return logExceptions
         End Function
 
-        Private Function GetUnsended_DR() As SqlClient.SqlDataReader
-            Dim oDB As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
-            Dim oCmd As New SqlClient.SqlCommand("LogException_GetUnsended", oDB)
+        Private Function GetUnsended_DR() As Microsoft.Data.SqlClient.SqlDataReader
+            Dim oDB As New Microsoft.Data.SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
+            Dim oCmd As New Microsoft.Data.SqlClient.SqlCommand("LogException_GetUnsended", oDB)
             oCmd.CommandType = CommandType.StoredProcedure
             oDB.Open()
             ' The open connection is handed to the returned reader, and CloseConnection closes it
@@ -117,7 +117,7 @@ Namespace Model.Providers.Database
         ''' </summary>
         Private Class LogExceptionGetUnsended
             Inherits Provider.StoredProcedureWrapperBase
-            Public Sub New(ByVal dataReader As SqlClient.SqlDataReader)
+            Public Sub New(ByVal dataReader As Microsoft.Data.SqlClient.SqlDataReader)
                 MyBase.new(dataReader)
             End Sub
             ''' <summary>

@@ -145,13 +145,13 @@ Namespace Model.Providers.Database
         ''' connection, even if reading or mapping a row throws.
         ''' </summary>
         Public Overrides Function LoadByInstallIdAndPeriod(ByVal installId As Integer, ByVal startDate As DateTime, ByVal endDate As DateTime) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.LogExceptionItem)
-            Dim logExceptionItems as New GartaNiaObjectList(Of LicenseManager.LogExceptionItem)
+            Dim logExceptionItems as New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.LogExceptionItem)
             Dim dr As LogExceptionItemLoad = Nothing
             Try
                 ' If GetLoad_DR throws, dr stays Nothing and the Finally skips Close.
                 dr = New LogExceptionItemLoad(GetLoad_DR(installId, startDate, endDate))
                 While dr.Read
-                    Dim item As LicenseManager.LogExceptionItem = New LicenseManager.LogExceptionItem(DatabaseProvider)
+                    Dim item As GartaNia.Fundamentals.Model.LicenseManager.LogExceptionItem = New GartaNia.Fundamentals.Model.LicenseManager.LogExceptionItem(DatabaseProvider)
                     If Not item Is Nothing Then
                         FillProperties(item, dr)
                         logExceptionItems.Add(item)

@@ -44,9 +44,9 @@ Namespace Model.Providers.Database
             Return objectList
         End Function
 
-        Private Function ModificationLog_LoadAll_DR() As SqlClient.SqlDataReader
-            Dim oDB As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
-            Dim oCmd As New SqlClient.SqlCommand("ModificationLog_LoadAll", oDB)
+        Private Function ModificationLog_LoadAll_DR() As Microsoft.Data.SqlClient.SqlDataReader
+            Dim oDB As New Microsoft.Data.SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
+            Dim oCmd As New Microsoft.Data.SqlClient.SqlCommand("ModificationLog_LoadAll", oDB)
             oCmd.CommandType = CommandType.StoredProcedure
             oDB.Open()
             ' The open connection is handed to the returned reader, and CloseConnection closes it
@@ -75,9 +75,9 @@ Namespace Model.Providers.Database
             Return objectData
         End Function
 
-        Private Function ModificationLog_LoadByNodeType_DR(ByVal nodeType As Enums.NodeType) As SqlClient.SqlDataReader
-            Dim oDB As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
-            Dim oCmd As New SqlClient.SqlCommand("ModificationLog_LoadByNodeType", oDB)
+        Private Function ModificationLog_LoadByNodeType_DR(ByVal nodeType As Enums.NodeType) As Microsoft.Data.SqlClient.SqlDataReader
+            Dim oDB As New Microsoft.Data.SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
+            Dim oCmd As New Microsoft.Data.SqlClient.SqlCommand("ModificationLog_LoadByNodeType", oDB)
             oCmd.Parameters.Add("@NodeType", SqlDbType.Int).Value = CInt(nodeType)
             oCmd.CommandType = CommandType.StoredProcedure
             oDB.Open()
@@ -90,7 +90,7 @@ Namespace Model.Providers.Database
         ''' </summary>
         Private Class ModificationLog_LoadAll
             Inherits Provider.StoredProcedureWrapperBase
-            Public Sub New(ByVal dataReader As SqlClient.SqlDataReader)
+            Public Sub New(ByVal dataReader As Microsoft.Data.SqlClient.SqlDataReader)
                 MyBase.New(dataReader)
             End Sub
             Protected Overrides Sub GetOrdinal()
@@ -114,7 +114,7 @@ Namespace Model.Providers.Database
 
         Private Class ModificationLog_LoadByNodeType
             Inherits Provider.StoredProcedureWrapperBase
-            Public Sub New(ByVal dataReader As SqlClient.SqlDataReader)
+            Public Sub New(ByVal dataReader As Microsoft.Data.SqlClient.SqlDataReader)
                 MyBase.New(dataReader)
             End Sub
             Protected Overrides Sub GetOrdinal()

@@ -32,8 +32,8 @@ Namespace Model.Providers.Database
         ''' is sent to Module_Delete.
         ''' </summary>
         Public Overrides Sub Delete(ByVal moduleId As Integer)
-            Dim conn As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
-            Dim sqlStmd As New SqlClient.SqlCommand("Module_Delete", conn)
+            Dim conn As New Microsoft.Data.SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
+            Dim sqlStmd As New Microsoft.Data.SqlClient.SqlCommand("Module_Delete", conn)
             ' InUse runs on its own connection and closes it. This connection is not opened until
             ' the check has passed, so an in-use module never opens it.
             If (InUse(moduleId)) Then
@@ -54,10 +54,10 @@ Namespace Model.Providers.Database
         Public Overrides Function InUse(ByVal moduleId As Integer) As Boolean
 
             ' declare database connection
-            Dim conn As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
+            Dim conn As New Microsoft.Data.SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
 
             ' create sql strored procedure command object
-            Dim sqlStmd As New SqlClient.SqlCommand("Module_InUse", conn)
+            Dim sqlStmd As New Microsoft.Data.SqlClient.SqlCommand("Module_InUse", conn)
 
             ' The Try/Finally closes the connection even when the procedure raises an error.
             Try
@@ -157,12 +157,12 @@ Namespace Model.Providers.Database
         ''' Returns an open reader that the caller owns. The connection stays open until that reader
         ''' is closed.
         ''' </summary>
-        Private Function ModuleLoadAll_DR() As SqlClient.SqlDataReader
+        Private Function ModuleLoadAll_DR() As Microsoft.Data.SqlClient.SqlDataReader
             ' declare database connection
-            Dim conn As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
+            Dim conn As New Microsoft.Data.SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
 
             ' create sql strored procedure command object
-            Dim sqlStmd As New SqlClient.SqlCommand("Module_LoadAll", conn)
+            Dim sqlStmd As New Microsoft.Data.SqlClient.SqlCommand("Module_LoadAll", conn)
 
             ' set command type 
             sqlStmd.CommandType = CommandType.StoredProcedure
@@ -218,10 +218,10 @@ Namespace Model.Providers.Database
         ''' Same ownership rule as ModuleLoadAll_DR: the caller must close the reader to free the
         ''' connection.
         ''' </summary>
-        Private Function ModuleLoadById_DR(ByVal moduleId As Integer) As SqlClient.SqlDataReader
+        Private Function ModuleLoadById_DR(ByVal moduleId As Integer) As Microsoft.Data.SqlClient.SqlDataReader
 
-            Dim conn As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
-            Dim sqlStmd As New SqlClient.SqlCommand("Module_LoadById", conn)
+            Dim conn As New Microsoft.Data.SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
+            Dim sqlStmd As New Microsoft.Data.SqlClient.SqlCommand("Module_LoadById", conn)
 
             'True parameters
             sqlStmd.Parameters.Add("@ModuleId", SqlDbType.Int).Value = moduleId
@@ -278,14 +278,14 @@ Namespace Model.Providers.Database
         ''' <summary>
         ''' The caller owns the returned reader. The connection closes with it.
         ''' </summary>
-        Private Function ModuleLoadByLicenseId_DR(licenseId As Integer) As SqlClient.SqlDataReader
+        Private Function ModuleLoadByLicenseId_DR(licenseId As Integer) As Microsoft.Data.SqlClient.SqlDataReader
 
 
             ' declare database connection
-            Dim conn As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
+            Dim conn As New Microsoft.Data.SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
 
             ' create sql strored procedure command object
-            Dim sqlStmd As New SqlClient.SqlCommand("Module_LoadByLicenseId", conn)
+            Dim sqlStmd As New Microsoft.Data.SqlClient.SqlCommand("Module_LoadByLicenseId", conn)
 
             sqlStmd.Parameters.Add("@LicenseId", SqlDbType.Int).Value = licenseId
 
@@ -305,10 +305,10 @@ Namespace Model.Providers.Database
         Public Overrides Function Save([module] As GartaNia.Fundamentals.Model.LicenseManager.[Module]) As Integer
 
             ' declare database connection
-            Dim conn As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
+            Dim conn As New Microsoft.Data.SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
 
             ' create sql strored procedure command object
-            Dim sqlStmd As New SqlClient.SqlCommand("Module_Save", conn)
+            Dim sqlStmd As New Microsoft.Data.SqlClient.SqlCommand("Module_Save", conn)
 
             Try
                 ' create sql consstraint parameters for storing output id
@@ -350,8 +350,8 @@ Namespace Model.Providers.Database
         End Function
 
         Public Overrides Function CheckName(ByVal moduleId As Integer, ByVal name As String) As Boolean
-            Dim conn As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
-            Dim sqlStmd As New SqlClient.SqlCommand("Module_CheckName", conn)
+            Dim conn As New Microsoft.Data.SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
+            Dim sqlStmd As New Microsoft.Data.SqlClient.SqlCommand("Module_CheckName", conn)
             sqlStmd.Parameters.Add("@ID", SqlDbType.Int).Value = moduleId
             sqlStmd.Parameters.Add("@Name", SqlDbType.NVarChar, 200).Value = name
             sqlStmd.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
@@ -384,7 +384,7 @@ Namespace Model.Providers.Database
             Private _Created As Integer
             Private _IsCountModule As Integer
 
-            Public Sub New(ByVal dataReader As SqlClient.SqlDataReader)
+            Public Sub New(ByVal dataReader As Microsoft.Data.SqlClient.SqlDataReader)
                 MyBase.New(dataReader)
             End Sub
 
@@ -451,7 +451,7 @@ Namespace Model.Providers.Database
             Private _Created As Integer
             Private _IsCountModule As Integer
 
-            Public Sub New(ByVal dataReader As SqlClient.SqlDataReader)
+            Public Sub New(ByVal dataReader As Microsoft.Data.SqlClient.SqlDataReader)
                 MyBase.New(dataReader)
             End Sub
 
@@ -515,7 +515,7 @@ Namespace Model.Providers.Database
             Private _Created As Integer
             Private _IsCountModule As Integer
 
-            Public Sub New(ByVal dataReader As SqlClient.SqlDataReader)
+            Public Sub New(ByVal dataReader As Microsoft.Data.SqlClient.SqlDataReader)
                 MyBase.New(dataReader)
             End Sub
 

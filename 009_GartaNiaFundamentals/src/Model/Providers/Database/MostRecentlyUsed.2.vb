@@ -90,7 +90,7 @@ Namespace Model.Providers.Database
             ' Title was taken from the raw name, so only DisplayName gets the extension. The
             ' concatenation adds no separator: "Report" with ".docx" gives "Report.docx", while
             ' with "docx" it gives "Reportdocx".
-            If Document.NeedShowExtension(.Extension) Then
+            If Global.GartaNia.Fundamentals.Model.Document.NeedShowExtension(.Extension) Then
               .DisplayName &= .Extension
             End If
 

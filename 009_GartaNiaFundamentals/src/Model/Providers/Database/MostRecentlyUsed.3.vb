@@ -408,7 +408,7 @@ Partial Public Class MostRecentlyUsed
 
 			' The IsImageFolder column is cast straight to FolderTypes, so its numeric values must
 			' match that enum.
-			.FolderType = DirectCast(dr.IsImageFolder, FileFolder.FolderTypes)
+			.FolderType = DirectCast(dr.IsImageFolder, GartaNia.Fundamentals.Model.FileFolder.FolderTypes)
 
 			.ParentId = dr.ParentId
 			.ParentType = DirectCast(dr.ParentNodeType, NodeType)

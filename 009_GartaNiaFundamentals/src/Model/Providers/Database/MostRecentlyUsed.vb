@@ -250,7 +250,7 @@ Namespace Model.Providers.Database
                         .Description = dr.Description
                         .Created = dr.Created
                         .LastEdited = dr.LastEdited
-                        .DocumentType = CType(dr.DocumentType, DocumentType)
+                        .DocumentType = CType(dr.DocumentType, Enums.DocumentType)
                         .CreatedBy = dr.CreatedBy
                         .IsUsedAsLetterMergeSource = dr.DocumentIsUsedAsLetterMergeSource
                         ' Linked documents are never reported as offline. This overrides the
@@ -424,7 +424,7 @@ Namespace Model.Providers.Database
                         .Description = dr.Description
                         .Created = dr.Created
                         .LastEdited = dr.LastEdited
-                        .DocumentType = CType(dr.DocumentType, DocumentType)
+                        .DocumentType = CType(dr.DocumentType, Enums.DocumentType)
                         .CreatedBy = dr.CreatedBy
                         .IsUsedAsLetterMergeSource = dr.DocumentIsUsedAsLetterMergeSource
                         ' A linked document is forced online after the offline flags have been

@@ -352,7 +352,7 @@ Namespace Model.Providers.Database
       Try
         ' The debug script is written only when the named debug file exists. Any failure while
         ' writing it is swallowed, so it can never stop a level from loading.
-        If General.Debug_CheckExistsDebugFile("DEBUG_74439.txt")
+        If Global.GartaNia.Fundamentals.Model.General.Debug_CheckExistsDebugFile("DEBUG_74439.txt")
           Debug_GetLevelOU_DR(parentId, parentNodeType, viewId, nextNodeId, nextNodeType, isOfflineNode, _
             showFormFolders, showShortCuts, showDocuments, showDocuments)
         End If
@@ -500,7 +500,7 @@ Namespace Model.Providers.Database
         sb.AppendLine(", @ShowShortCuts = @ShowShortCuts ")
         sb.AppendLine(", @AlwaysCheckChildDocuments = @AlwaysCheckChildDocuments ")
       sb.AppendLine("GO ")
-      General.Debug_CheckExistsDebugFileAndTrackToIt(sb.ToString(), "DEBUG_74439.txt")
+      Global.GartaNia.Fundamentals.Model.General.Debug_CheckExistsDebugFileAndTrackToIt(sb.ToString(), "DEBUG_74439.txt")
       End Sub
 
     ''' <summary>

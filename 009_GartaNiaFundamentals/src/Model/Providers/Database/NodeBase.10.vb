@@ -398,7 +398,7 @@ Partial Public Class NodeBase
         Dim nodeList As GartaNiaObjectList(Of Model.Nodes.NodeBase) = New GartaNiaObjectList(Of Model.Nodes.NodeBase)()
 
         ' A Nothing result, or zero groups, returns an empty list.
-        Dim groupList As GartaNiaObjectList(Of Group) = Group.LoadOrganizationalUnitsForCurrentUser(Provider)
+        Dim groupList As GartaNiaObjectList(Of Group) = GartaNia.Fundamentals.Model.Users.Group.LoadOrganizationalUnitsForCurrentUser(Provider)
 
         If groupList IsNot Nothing Then
             ' Collapse the OU node if the current user only belongs to one OU (don't show the OU node)
@@ -454,7 +454,7 @@ Partial Public Class NodeBase
 
         Dim list As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Currency.Currency) = GartaNia.Fundamentals.Model.Currency.Currency.LoadAll(DatabaseProvider)
 
-        For Each Item As Currency.Currency In list
+        For Each Item As GartaNia.Fundamentals.Model.Currency.Currency In list
             Dim T As Model.Nodes.CurrencyNode = Model.Nodes.CurrencyNode.Create(DatabaseProvider)
             T.Name = Item.CurrencyCode
             T.Id = Item.CurrencyId
@@ -476,7 +476,7 @@ Partial Public Class NodeBase
     Private Function NoteTypeNode_LoadTreeLevel(parentId As Integer, parentType As NodeType, treeType As TreeType) As GartaNiaObjectList(Of Model.Nodes.NodeBase)
         Dim noteTypeList As GartaNiaObjectList(Of Model.Nodes.NodeBase) = New GartaNiaObjectList(Of Model.Nodes.NodeBase)()
 
-        Dim loadedNoteTypeList As GartaNiaObjectList(Of NoteType) = NoteType.LoadAll(DatabaseProvider)
+        Dim loadedNoteTypeList As GartaNiaObjectList(Of NoteType) = GartaNia.Fundamentals.Model.NoteType.LoadAll(DatabaseProvider)
 
         ' A Nothing or empty result gives an empty list.
         If loadedNoteTypeList IsNot Nothing AndAlso loadedNoteTypeList.Count > 0 Then

@@ -257,8 +257,8 @@ Partial Public Class NodeBase
     Private Function OU_LoadArchieveFolders(parentId As Integer) As GartaNiaObjectList(Of Model.Nodes.NodeBase)
         Dim result As New GartaNiaObjectList(Of Model.Nodes.NodeBase)
 
-        Dim folders As GartaNiaDictionary(Of ArchiveFolder.FolderTypes, ArchiveFolder) = DatabaseProvider.ArchiveFolder.LoadFolders()
-        For Each kvp As KeyValuePair(Of ArchiveFolder.FolderTypes, ArchiveFolder) In folders
+        Dim folders As GartaNiaDictionary(Of GartaNia.Fundamentals.Model.ArchiveFolder.FolderTypes, ArchiveFolder) = DatabaseProvider.ArchiveFolder.LoadFolders()
+        For Each kvp As KeyValuePair(Of GartaNia.Fundamentals.Model.ArchiveFolder.FolderTypes, ArchiveFolder) In folders
             Dim folderNode As New ArchiveFolderNode(DatabaseProvider)
             With folderNode
                 ' The Id is the folder type's enum value, not a database record id. Expanding or
@@ -291,8 +291,8 @@ Partial Public Class NodeBase
     Private Function OU_LoadAutomaticDiscardingArchieveFolders(parentId As Integer) As GartaNiaObjectList(Of Model.Nodes.NodeBase)
         Dim result As New GartaNiaObjectList(Of Model.Nodes.NodeBase)
 
-        Dim folders As GartaNiaDictionary(Of AutomaticDiscardingArchiveFolder.FolderTypes, AutomaticDiscardingArchiveFolder) = DatabaseProvider.AutomaticDiscardingArchiveFolder.LoadFolders()
-        For Each kvp As KeyValuePair(Of AutomaticDiscardingArchiveFolder.FolderTypes, AutomaticDiscardingArchiveFolder) In folders
+        Dim folders As GartaNiaDictionary(Of GartaNia.Fundamentals.Model.AutomaticDiscardingArchiveFolder.FolderTypes, AutomaticDiscardingArchiveFolder) = DatabaseProvider.AutomaticDiscardingArchiveFolder.LoadFolders()
+        For Each kvp As KeyValuePair(Of GartaNia.Fundamentals.Model.AutomaticDiscardingArchiveFolder.FolderTypes, AutomaticDiscardingArchiveFolder) In folders
 
             Dim folderNode As New AutomaticDiscardingArchiveFolderNode(DatabaseProvider)
             With folderNode
@@ -364,8 +364,8 @@ Partial Public Class NodeBase
         nodes.Add(tmpFavouriteVirtualNode)
 
         ' Only show subscription folder if module is available and corresponding permissions are set.
-        If AdministrativeFunction.HasPermission(DatabaseProvider, DatabaseProvider.CurrentUser.UserId, [Function].Alert_Subscribe) _
-            OrElse AdministrativeFunction.HasPermission(DatabaseProvider, DatabaseProvider.CurrentUser.UserId, [Function].Alert_SubscribeonBehalf) Then
+        If AdministrativeFunction.HasPermission(DatabaseProvider, DatabaseProvider.CurrentUser.UserId, GartaNia.Fundamentals.Enums.Function.Alert_Subscribe) _
+            OrElse AdministrativeFunction.HasPermission(DatabaseProvider, DatabaseProvider.CurrentUser.UserId, GartaNia.Fundamentals.Enums.Function.Alert_SubscribeonBehalf) Then
             ' Either subscribe permission is enough, but the Alert licence module is also
             ' required.
             If License.HasModule(Model.License.LicenseType.Alert) Then
@@ -415,8 +415,8 @@ Partial Public Class NodeBase
 
         ' Check if we have to add virtual node for recycle bin
         ' regarding permissions.
-        If AdministrativeFunction.HasPermission(DatabaseProvider, DatabaseProvider.CurrentUser.UserId, [Function].RecycleBinManager_View) _
-            OrElse AdministrativeFunction.HasPermission(DatabaseProvider, DatabaseProvider.CurrentUser.UserId, [Function].RecycleBinManager_ViewAndRestoreOwn) Then
+        If AdministrativeFunction.HasPermission(DatabaseProvider, DatabaseProvider.CurrentUser.UserId, GartaNia.Fundamentals.Enums.Function.RecycleBinManager_View) _
+            OrElse AdministrativeFunction.HasPermission(DatabaseProvider, DatabaseProvider.CurrentUser.UserId, GartaNia.Fundamentals.Enums.Function.RecycleBinManager_ViewAndRestoreOwn) Then
 
             Dim nodeRecycleBin As New GartaNia.Fundamentals.Model.Nodes.VirtualNode(CType(DatabaseProvider, Fundamentals.Model.Provider))
             ' NodeType ArchieveFolder makes OU_LoadTreeLevel expand this node through
@@ -433,7 +433,7 @@ Partial Public Class NodeBase
 
         ' This node needs both the AutomaticDiscarding licence module and the access permission.
         If License.HasModule(Model.License.LicenseType.AutomaticDiscarding) Then
-            If AdministrativeFunction.HasPermission(DatabaseProvider, DatabaseProvider.CurrentUser.UserId, [Function].AutomaticDiscarding_AccessDiscardingRecycleBin) Then
+            If AdministrativeFunction.HasPermission(DatabaseProvider, DatabaseProvider.CurrentUser.UserId, GartaNia.Fundamentals.Enums.Function.AutomaticDiscarding_AccessDiscardingRecycleBin) Then
 
                 Dim nodeRecycleBin As New GartaNia.Fundamentals.Model.Nodes.VirtualNode(CType(DatabaseProvider, Fundamentals.Model.Provider))
                 ' NodeType AutomaticDiscardingArchieveFolder routes expansion to

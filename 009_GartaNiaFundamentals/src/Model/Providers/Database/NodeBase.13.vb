@@ -496,17 +496,17 @@ Namespace Model.Providers.Database
             If selectedLoadType = LoadType.LoadAll OrElse selectedLoadType = LoadType.LoadMailOnly Then
                 ' The mail, meeting request and task roots each also require the advanced Outlook
                 ' features switch, whatever the load type.
-                If Email.Email.AdvancedOutlookFeaturesEnabled Then
+                If Global.GartaNia.Fundamentals.Model.Email.Email.AdvancedOutlookFeaturesEnabled Then
                     nodes.Add(TemplateBase.CreateMailRoot(DatabaseProvider))
                 End If
             End If
             If selectedLoadType = LoadType.LoadAll OrElse selectedLoadType = LoadType.LoadMeetingRequests Then
-                If Email.Email.AdvancedOutlookFeaturesEnabled Then
+                If Global.GartaNia.Fundamentals.Model.Email.Email.AdvancedOutlookFeaturesEnabled Then
                     nodes.Add(TemplateBase.CreateMeetingRequestRoot(DatabaseProvider))
                 End If
             End If
             If selectedLoadType = LoadType.LoadAll OrElse selectedLoadType = LoadType.LoadTasks Then
-                If Email.Email.AdvancedOutlookFeaturesEnabled Then
+                If Global.GartaNia.Fundamentals.Model.Email.Email.AdvancedOutlookFeaturesEnabled Then
                     nodes.Add(TemplateBase.CreateTaskRoot(DatabaseProvider))
                 End If
             End If
@@ -539,7 +539,7 @@ Namespace Model.Providers.Database
             ' view permission. Its NodeType is TemplateRecycleBin, which is what routes its
             ' expansion to Template_LoadRecycleBin.
             If (selectedLoadType = LoadType.LoadAll) AndAlso
-               (AdministrativeFunction.HasPermission(DatabaseProvider, DatabaseProvider.CurrentUser.UserId, [Function].TemplateRecycleBinManager_View)) Then
+               (AdministrativeFunction.HasPermission(DatabaseProvider, DatabaseProvider.CurrentUser.UserId, GartaNia.Fundamentals.Enums.Function.TemplateRecycleBinManager_View)) Then
 
                 Dim recycleBinNode As VirtualNode = New VirtualNode(DatabaseProvider)
                 recycleBinNode.NodeType = CInt(NodeType.TemplateRecycleBin)
@@ -569,9 +569,9 @@ Namespace Model.Providers.Database
         ''' </summary>
         Private Function Template_LoadRecycleBin(ByVal parentId As Integer, ByVal parentType As NodeType) As GartaNiaObjectList(Of Model.Nodes.NodeBase)
             Dim currentFolders As GartaNiaObjectList(Of Model.Nodes.NodeBase) = New GartaNiaObjectList(Of Model.Nodes.NodeBase)
-            Dim templateArchiveFolders As GartaNiaDictionary(Of TemplateArchiveFolder.FolderTypes, TemplateArchiveFolder) = DatabaseProvider.TemplateArchiveFolder.LoadFolders
+            Dim templateArchiveFolders As GartaNiaDictionary(Of GartaNia.Fundamentals.Model.TemplateArchiveFolder.FolderTypes, TemplateArchiveFolder) = DatabaseProvider.TemplateArchiveFolder.LoadFolders
 
-            For Each archiveFolderEntry As KeyValuePair(Of TemplateArchiveFolder.FolderTypes, TemplateArchiveFolder) In templateArchiveFolders
+            For Each archiveFolderEntry As KeyValuePair(Of GartaNia.Fundamentals.Model.TemplateArchiveFolder.FolderTypes, TemplateArchiveFolder) In templateArchiveFolders
                 Dim currentFolderNode As TemplateArchiveFolderNode = New TemplateArchiveFolderNode(DatabaseProvider)
 
                 With currentFolderNode

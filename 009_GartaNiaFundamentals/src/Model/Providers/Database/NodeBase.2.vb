@@ -49,7 +49,7 @@ Namespace Model.Providers.Database
          ' is served, and every other parent throws below.
          If parentType = NodeType.RootNode OrElse skipRootNode = False Then
             Try
-               Dim allowedContactTypes As GartaNiaObjectList(Of AddressBook.ContactType) = AddressBook.ContactType.LoadAllAllowed(DatabaseProvider)
+               Dim allowedContactTypes As GartaNiaObjectList(Of AddressBook.ContactType) = GartaNia.Fundamentals.Model.AddressBook.ContactType.LoadAllAllowed(DatabaseProvider)
                If allowedContactTypes Is Nothing OrElse allowedContactTypes.Count = 0 Then
                   Return record
                End If
@@ -98,7 +98,7 @@ Namespace Model.Providers.Database
             Dim settingDropDownValueNew As GartaNia.Fundamentals.Model.Setting.Value = GartaNia.Fundamentals.Model.Setting.Value.LoadById(DatabaseProvider, SettingEnum.AllowEditSynchronizedObjectsSynchronization)
             Dim settingItem As SettingDropDownItemNew = SettingDropDownItemNew.NotDefined
             If settingDropDownValueNew IsNot Nothing Then
-               settingItem = CType(settingDropDownValueNew, Setting.DropDownValueNew)(TypeSetting.UserSetting)
+               settingItem = CType(settingDropDownValueNew, GartaNia.Fundamentals.Model.Setting.DropDownValueNew)(TypeSetting.UserSetting)
             End If
             If settingItem = SettingDropDownItemNew.NotDefined Then
                settingItem = GartaNia.Fundamentals.Model.Setting.DropDownValueNew.GetDefaultItemForDropDownListItem(DatabaseProvider, SettingEnum.AllowEditSynchronizedObjectsSynchronization)
@@ -119,7 +119,7 @@ Namespace Model.Providers.Database
          If parentType = NodeType.RootNode Then
 
             Try
-               Dim allowedContactTypes As GartaNiaObjectList(Of AddressBook.ContactType) = AddressBook.ContactType.LoadAllAllowed(DatabaseProvider)
+               Dim allowedContactTypes As GartaNiaObjectList(Of AddressBook.ContactType) = GartaNia.Fundamentals.Model.AddressBook.ContactType.LoadAllAllowed(DatabaseProvider)
                If allowedContactTypes Is Nothing OrElse allowedContactTypes.Count = 0 Then
                   Return record
                End If
@@ -178,7 +178,7 @@ Namespace Model.Providers.Database
          If parentType = NodeType.RootNode Then
 
             Try
-               Dim allowedContactTypes As GartaNiaObjectList(Of AddressBook.ContactType) = AddressBook.ContactType.LoadAllAllowed(DatabaseProvider)
+               Dim allowedContactTypes As GartaNiaObjectList(Of AddressBook.ContactType) = GartaNia.Fundamentals.Model.AddressBook.ContactType.LoadAllAllowed(DatabaseProvider)
                If allowedContactTypes Is Nothing OrElse allowedContactTypes.Count = 0 Then
                   Return record
                End If

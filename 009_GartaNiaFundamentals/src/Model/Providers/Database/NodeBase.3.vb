@@ -24,7 +24,7 @@ Namespace Model.Providers.Database
             ' Id falls through to the final Return Nothing.
             If parentType = NodeType.FileTypeNode AndAlso parentId = 10 Then
                 'Check permissions..
-                If AdministrativeFunction.HasPermission(DatabaseProvider, DatabaseProvider.UserId, [Function].General_MetaFormsFiles) Then
+                If AdministrativeFunction.HasPermission(DatabaseProvider, DatabaseProvider.UserId, GartaNia.Fundamentals.Enums.Function.General_MetaFormsFiles) Then
 
                     ' Each group is marked HasChildren so that expanding it comes back through the
                     ' DesignerFieldGroupNode branch below. No sort follows, so the groups are
@@ -309,7 +309,7 @@ Namespace Model.Providers.Database
                                 .Extension = dr.Extension
                                 .Link = dr.Link
                                 .LinkType = CType(dr.LinkType, LinkType)
-                                .Type = CType(dr.DocumentType, DocumentType)
+                                .Type = CType(dr.DocumentType, Enums.DocumentType)
                                 .Status = dr.DocumentStatus
                                 .Locked = dr.Locked
                                 .ParentFileIsLocked = dr.ParentFileIsLocked

@@ -233,7 +233,7 @@ Partial Public Class NodeBase
       ' Subforms of a designer form are loaded through the form model, sorted by name, not through
       ' the FormsByType reader.
       Dim dnForms As GartaNiaObjectList(Of Model.MetaForms.Form) =
-        Model.MetaForms.Form.LoadByParentId(Me.DatabaseProvider, parentId, MetaForms.Form.SortType.ByName)
+        Model.MetaForms.Form.LoadByParentId(Me.DatabaseProvider, parentId, Global.GartaNia.Fundamentals.Model.MetaForms.Form.SortType.ByName)
 
       For Each dnForm As Model.MetaForms.Form In dnForms
         Dim node As New GartaNia.Fundamentals.Model.Nodes.DesignerModelFormNode(Me.DatabaseProvider)
@@ -275,47 +275,47 @@ Partial Public Class NodeBase
     'Note: Until next As is behaving in a weird way, when used with the Permissions it should not be commented into one row.
 
     'Add files
-    If Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, [Function].General_MetaFormsFiles) Then
+    If GartaNia.Fundamentals.Model.Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, GartaNia.Fundamentals.Enums.Function.General_MetaFormsFiles) Then
       nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Files, GartaNia.Fundamentals.Enums.Designer.FormKind.General))
     End If
 
     'Add Documents
-    If Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, [Function].General_MetaFormsFiles) Then
+    If GartaNia.Fundamentals.Model.Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, GartaNia.Fundamentals.Enums.Function.General_MetaFormsFiles) Then
       nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Documents, GartaNia.Fundamentals.Enums.Designer.FormKind.General))
     End If
 
     'Add Letters
-    If Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, [Function].General_MetaFormsFiles) Then
+    If GartaNia.Fundamentals.Model.Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, GartaNia.Fundamentals.Enums.Function.General_MetaFormsFiles) Then
       nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Letters, GartaNia.Fundamentals.Enums.Designer.FormKind.General))
     End If
 
     'Add Tasks 
-    If Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, [Function].General_MetaFormsFiles) Then
+    If GartaNia.Fundamentals.Model.Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, GartaNia.Fundamentals.Enums.Function.General_MetaFormsFiles) Then
       nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Tasks, GartaNia.Fundamentals.Enums.Designer.FormKind.General))
     End If
 
     'Add Organization
-    If Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, [Function].General_MetaFormsFiles) Then
+    If GartaNia.Fundamentals.Model.Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, GartaNia.Fundamentals.Enums.Function.General_MetaFormsFiles) Then
       nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Organization, GartaNia.Fundamentals.Enums.Designer.FormKind.General))
     End If
 
     'Add Persons
-    If Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, [Function].General_MetaFormsFiles) Then
+    If GartaNia.Fundamentals.Model.Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, GartaNia.Fundamentals.Enums.Function.General_MetaFormsFiles) Then
       nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Persons, GartaNia.Fundamentals.Enums.Designer.FormKind.General))
     End If
 
     'Add Workflow Forms
-    If Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, [Function].General_MetaFormsFiles) Then
+    If GartaNia.Fundamentals.Model.Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, GartaNia.Fundamentals.Enums.Function.General_MetaFormsFiles) Then
       nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.WorkFlowForms, GartaNia.Fundamentals.Enums.Designer.FormKind.General))
     End If
 
     'Add Users
-    If Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, [Function].General_MetaFormsFiles) Then
+    If GartaNia.Fundamentals.Model.Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, GartaNia.Fundamentals.Enums.Function.General_MetaFormsFiles) Then
       nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Users, GartaNia.Fundamentals.Enums.Designer.FormKind.General))
     End If
 
     'Add Mailing list
-    If Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, [Function].General_MetaFormsFiles) Then
+    If GartaNia.Fundamentals.Model.Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, GartaNia.Fundamentals.Enums.Function.General_MetaFormsFiles) Then
       nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.MailingLists, GartaNia.Fundamentals.Enums.Designer.FormKind.General))
       ' The CheckInDoc group is added under the same check as the mailing list group.
       nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.CheckInDoc, GartaNia.Fundamentals.Enums.Designer.FormKind.General))
@@ -330,12 +330,12 @@ Partial Public Class NodeBase
     'Note: Until next As is behaving in a weird way, when used with the Permissions it should not be commented into one row.
 
     'Add files
-    If Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, [Function].General_MetaFormsFiles) Then
+    If GartaNia.Fundamentals.Model.Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, GartaNia.Fundamentals.Enums.Function.General_MetaFormsFiles) Then
       nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Files, GartaNia.Fundamentals.Enums.Designer.FormKind.MetaFormsMobileDesigner))
     End If
 
     'Add Documents
-    If Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, [Function].General_MetaFormsFiles) Then
+    If GartaNia.Fundamentals.Model.Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, GartaNia.Fundamentals.Enums.Function.General_MetaFormsFiles) Then
       nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Documents, GartaNia.Fundamentals.Enums.Designer.FormKind.MetaFormsMobileDesigner))
     End If
 
@@ -348,12 +348,12 @@ Partial Public Class NodeBase
     'Note: Until next As is behaving in a weird way, when used with the Permissions it should not be commented into one row.
 
     'Add files
-    If Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, [Function].General_MetaFormsFiles) Then
+    If GartaNia.Fundamentals.Model.Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, GartaNia.Fundamentals.Enums.Function.General_MetaFormsFiles) Then
       nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Files, GartaNia.Fundamentals.Enums.Designer.FormKind.MetaFormsTabletDesigner))
     End If
 
     'Add Documents
-    If Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, [Function].General_MetaFormsFiles) Then
+    If GartaNia.Fundamentals.Model.Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, GartaNia.Fundamentals.Enums.Function.General_MetaFormsFiles) Then
       nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Documents, GartaNia.Fundamentals.Enums.Designer.FormKind.MetaFormsTabletDesigner))
     End If
 
@@ -366,17 +366,17 @@ Partial Public Class NodeBase
     'Note: Until next As is behaving in a weird way, when used with the Permissions it should not be commented into one row.
 
     'Add files
-    If Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, [Function].General_MetaFormsFiles) Then
+    If GartaNia.Fundamentals.Model.Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, GartaNia.Fundamentals.Enums.Function.General_MetaFormsFiles) Then
       nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Files, GartaNia.Fundamentals.Enums.Designer.FormKind.MetaFormsDnweDesigner))
     End If
 
     'Add Documents
-    If Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, [Function].General_MetaFormsFiles) Then
+    If GartaNia.Fundamentals.Model.Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, GartaNia.Fundamentals.Enums.Function.General_MetaFormsFiles) Then
       nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Documents, GartaNia.Fundamentals.Enums.Designer.FormKind.MetaFormsDnweDesigner))
     End If
 
     'Add Users
-    If Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, [Function].General_MetaFormsFiles) Then
+    If GartaNia.Fundamentals.Model.Permission.AdministrativeFunction.HasPermission(Me.DatabaseProvider, Me.DatabaseProvider.CurrentUser.UserId, GartaNia.Fundamentals.Enums.Function.General_MetaFormsFiles) Then
       nodeList.Add(Me.CreateGroupNode(parentId, parentType, FormType.Users, GartaNia.Fundamentals.Enums.Designer.FormKind.MetaFormsDnweDesigner))
     End If
 

@@ -299,7 +299,7 @@ Namespace Model.Providers.Database
 								' user sees.
 								result.Add(SeparatorNode.Create(DatabaseProvider))
 								Dim alertsNode As ActiveAlertsNode = ActiveAlertsNode.Create(DatabaseProvider)
-								Dim newAlertCount As Integer = Alert.Alert.GetNewAlertsCount(DatabaseProvider)
+								Dim newAlertCount As Integer = GartaNia.Fundamentals.Model.Alert.Alert.GetNewAlertsCount(DatabaseProvider)
 								' The count appears in the label, and the label is bold, only when
 								' there are new alerts. For example, 3 new alerts give
 								' "@Alert_AlertsX" with "3". With no new alerts the name set by

@@ -513,7 +513,7 @@ Namespace Model.Providers.Database
         ' use it.
         Notification.NotificationId = command.Parameters("@ReturnId").Value
 
-        ' @EntryDataId must come back non-null, because Convert.ToInt32 throws
+        ' @EntryDataId must come back non-null, because System.Convert.ToInt32 throws
         ' InvalidCastException on DBNull.
         Dim entryDataId As Integer = System.Convert.ToInt32(command.Parameters("@EntryDataId").Value)
 

@@ -23,14 +23,14 @@ Namespace Model.Providers.Database
         ''' are no rows it returns an empty list, never Nothing.
         ''' </summary>
         Public Overrides Function LoadByNotificationId(ByVal notificationId As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Notification.NotificationReminder)
-            Dim ObjectList As New GartaNiaObjectList(Of Notification.NotificationReminder)
+            Dim ObjectList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Notification.NotificationReminder)
             ' Left unassigned so that if building the reader throws, dr is still Nothing and the
             ' Finally block skips Close.
             Dim dr As NotificationReminderSelectByNotificationId
             Try
                 dr = New NotificationReminderSelectByNotificationId(NotificationReminderSelectByNotificationId_DR(notificationId))
                 While dr.Read
-                    Dim notificationReminder As New Notification.NotificationReminder(DatabaseProvider)
+                    Dim notificationReminder As New GartaNia.Fundamentals.Model.Notification.NotificationReminder(DatabaseProvider)
                     FillProperties(notificationReminder, dr)
                     ObjectList.Add(notificationReminder)
                 End While
@@ -86,12 +86,12 @@ Namespace Model.Providers.Database
         ''' NotificationReminder_SelectToRemind. Returns an empty list when it yields no rows.
         ''' </summary>
         Public Overrides Function LoadToRemind() As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Notification.NotificationReminder)
-            Dim ObjectList As New GartaNiaObjectList(Of Notification.NotificationReminder)
+            Dim ObjectList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Notification.NotificationReminder)
             Dim dr As NotificationReminderSelectToRemind
             Try
                 dr = New NotificationReminderSelectToRemind(NotificationReminderSelectToRemind_DR())
                 While dr.Read
-                    Dim notificationReminder As New Notification.NotificationReminder(DatabaseProvider)
+                    Dim notificationReminder As New GartaNia.Fundamentals.Model.Notification.NotificationReminder(DatabaseProvider)
                     FillProperties(notificationReminder, dr)
                     ObjectList.Add(notificationReminder)
                 End While
@@ -108,13 +108,13 @@ Namespace Model.Providers.Database
         ''' the first row is read if the procedure returns more.
         ''' </summary>
         Public Overrides Function LoadById(ByVal reminderId As Integer) As GartaNia.Fundamentals.Model.Notification.NotificationReminder
-            Dim ObjectData As Notification.NotificationReminder
+            Dim ObjectData As GartaNia.Fundamentals.Model.Notification.NotificationReminder
             Dim dr As NotificationReminderLoadById
 
             Try
                 dr = New NotificationReminderLoadById(NotificationReminderLoadById_DR(reminderId))
                 If dr.Read Then
-                    ObjectData = New Notification.NotificationReminder(DatabaseProvider)
+                    ObjectData = New GartaNia.Fundamentals.Model.Notification.NotificationReminder(DatabaseProvider)
                     FillProperties(ObjectData, dr)
                 End If
             Finally

@@ -52,13 +52,13 @@ Namespace Model.Providers.Database
         ''' an empty list when there are no rows.
         ''' </summary>
         Public Overrides Function LoadAll() As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Notification.NotificationReminderLog)
-            Dim ObjectList As New GartaNiaObjectList(Of Notification.NotificationReminderLog)
+            Dim ObjectList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Notification.NotificationReminderLog)
             Dim dr As NotificationReminderLogLoadAll
             Try
                 ' If this throws, dr stays Nothing, which the Finally check relies on.
                 dr = New NotificationReminderLogLoadAll(NotificationReminderLogLoadAll_DR())
                 While dr.Read
-                    Dim notificationReminderLog As New Notification.NotificationReminderLog(DatabaseProvider)
+                    Dim notificationReminderLog As New GartaNia.Fundamentals.Model.Notification.NotificationReminderLog(DatabaseProvider)
                     FillProperties(notificationReminderLog, dr)
                     ObjectList.Add(notificationReminderLog)
                 End While

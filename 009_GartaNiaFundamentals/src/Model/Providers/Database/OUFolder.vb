@@ -182,7 +182,7 @@ Namespace Model.Providers.Database
             If logEntryData = "" Then
                 logEntryData = File.GetMoveLogString(fromPath, toPath, DatabaseProvider, "")
             Else
-                logEntryData &= LogEntry.GetLogEntryDataString("Location", fromPath, toPath)
+                logEntryData &= GartaNia.Fundamentals.Model.Log.LogEntry.GetLogEntryDataString("Location", fromPath, toPath)
             End If
 
             ' Stored against the folder id, with the current user as the actor.

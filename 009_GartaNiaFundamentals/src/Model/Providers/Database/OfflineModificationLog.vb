@@ -44,9 +44,9 @@ Namespace Model.Providers.Database
             Return objectData
         End Function
 
-        Private Function OfflineModificationLog_LoadByUserId_DR(ByVal userId As Integer) As SqlClient.SqlDataReader
-            Dim oDB As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
-            Dim oCmd As New SqlClient.SqlCommand("OfflineModificationLog_LoadByUserId", oDB)
+        Private Function OfflineModificationLog_LoadByUserId_DR(ByVal userId As Integer) As Microsoft.Data.SqlClient.SqlDataReader
+            Dim oDB As New Microsoft.Data.SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
+            Dim oCmd As New Microsoft.Data.SqlClient.SqlCommand("OfflineModificationLog_LoadByUserId", oDB)
             oCmd.Parameters.Add("@UserId", SqlDbType.Int).Value = userId
             oCmd.CommandType = CommandType.StoredProcedure
             oDB.Open()
@@ -55,7 +55,7 @@ Namespace Model.Providers.Database
 
         Private Class OfflineModificationLog_LoadByUserId
             Inherits Provider.StoredProcedureWrapperBase
-            Public Sub New(ByVal dataReader As SqlClient.SqlDataReader)
+            Public Sub New(ByVal dataReader As Microsoft.Data.SqlClient.SqlDataReader)
                 MyBase.New(dataReader)
             End Sub
             Protected Overrides Sub GetOrdinal()
@@ -91,8 +91,8 @@ Namespace Model.Providers.Database
         ''' server error surfaces as a SqlException.
         ''' </summary>
         Public Overrides Sub UpdateLastSync(ByVal userId As Integer)
-            Dim oDB As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
-            Dim oCmd As New SqlClient.SqlCommand("OfflineModificationLog_UpdateLastSync", oDB)
+            Dim oDB As New Microsoft.Data.SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
+            Dim oCmd As New Microsoft.Data.SqlClient.SqlCommand("OfflineModificationLog_UpdateLastSync", oDB)
             oCmd.Parameters.Add("@UserId", SqlDbType.Int).Value = userId
             oCmd.CommandType = CommandType.StoredProcedure
             oDB.Open()

@@ -192,7 +192,7 @@ Namespace Model.Providers.Database
                 Case Else
             End Select
 
-            Dim newCustomField = MetaForms.Field.Create(provider)
+            Dim newCustomField = Global.GartaNia.Fundamentals.Model.MetaForms.Field.Create(provider)
             newCustomField.Name = fieldName
             newCustomField.Type = type
 
@@ -250,7 +250,7 @@ Namespace Model.Providers.Database
                     Try
                         Try
                             Dim supressDateFrom = 3
-                            'INFO: Komischerweise funktioniert bei diesen nummerischen Werten Convert.ToDouble in einem en-US oder engl-Szenario nur, wenn das Komma gegen den Punkt ausgetauscht wird
+                            'INFO: Komischerweise funktioniert bei diesen nummerischen Werten System.Convert.ToDouble in einem en-US oder engl-Szenario nur, wenn das Komma gegen den Punkt ausgetauscht wird
                             'das wiederum funktioniert auf deutsch falsch...
                             'deshalb diese bemerkenswerte TryParse mit Invariant
                             Dim valueDouble As Double
@@ -322,9 +322,9 @@ Namespace Model.Providers.Database
 
             ' if we have a category, we have to examine the parts' names
             ' returns the name of the part
-            Dim partsList As GartaNiaObjectList(Of Part.Part) = Nothing
+            Dim partsList As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Part.Part) = Nothing
 
-            If MetaForms.Field.IsKindOfPicker(field) Then
+            If Global.GartaNia.Fundamentals.Model.MetaForms.Field.IsKindOfPicker(field) Then
                 ' get the parts
                 If document IsNot Nothing Then
                     If Not document.PartsAreLoaded Then
@@ -362,7 +362,7 @@ Namespace Model.Providers.Database
                             If fieldNode.Name.ToLower() = field.Name.ToLower() Then
                                 'für Bug #712
                                 Try
-                                    'INFO: Komischerweise funktioniert bei diesen nummerischen Werten Convert.ToDouble in einem en-US oder engl-Szenario nur, wenn das Komma gegen den Punkt ausgetauscht wird
+                                    'INFO: Komischerweise funktioniert bei diesen nummerischen Werten System.Convert.ToDouble in einem en-US oder engl-Szenario nur, wenn das Komma gegen den Punkt ausgetauscht wird
                                     'das wiederum funktioniert auf deutsch falsch...
                                     'deshalb diese bemerkenswerte TryParse mit Invariant
                                     Dim supressDateFrom = 3
@@ -437,7 +437,7 @@ Namespace Model.Providers.Database
                         If fieldNode.Name.ToLower() = field.Name.ToLower() Then
                             'für Bug #712
                             Try
-                                'INFO: Komischerweise funktioniert bei diesen nummerischen Werten Convert.ToDouble in einem en-US oder engl-Szenario nur, wenn das Komma gegen den Punkt ausgetauscht wird
+                                'INFO: Komischerweise funktioniert bei diesen nummerischen Werten System.Convert.ToDouble in einem en-US oder engl-Szenario nur, wenn das Komma gegen den Punkt ausgetauscht wird
                                 'das wiederum funktioniert auf deutsch falsch...
                                 'deshalb diese bemerkenswerte TryParse mit Invariant
                                 Dim supressDateFrom = 3
@@ -481,7 +481,7 @@ Namespace Model.Providers.Database
         ''' search.
         ''' </summary>
         Public Overrides Function PerformSearch(search As Model.Search, cultureName As String, documentIdString As String, fileIdString As String, fileFolderIdString As String, ouFolderIDString As String) As GartaNiaObjectList(Of HierarchyItem)
-            MetaForms.Field.StartUsingCache()
+            Global.GartaNia.Fundamentals.Model.MetaForms.Field.StartUsingCache()
             Dim multipleCustomFieldsAllowed As Boolean = False
             Dim dictOfCustomFieldsAndTheirTypes As New Dictionary(Of String, Enums.Designer.BaseFieldType)
             Dim visibleColumns As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
@@ -528,7 +528,7 @@ Namespace Model.Providers.Database
                 foundNodes.Sort(sortCriteria, False, cultureName)
                 foundNodes.Insert(0, firstItem)
             End If
-            MetaForms.Field.StopUsingCache()
+            Global.GartaNia.Fundamentals.Model.MetaForms.Field.StopUsingCache()
             Return foundNodes
         End Function
 

@@ -229,7 +229,7 @@ Namespace Model.Providers.Database
                 .ParentType = CType(dr.NodeType, NodeType)
                 .DisplayName = dr.DisplayName
                 .CheckedOutToId = dr.CheckOutTo
-                .CheckedOutTo = UserInformation.LoadById(Provider, dr.CheckOutTo)
+                .CheckedOutTo = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CheckOutTo)
                 .Created = dr.Created
                 .CreatedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
                 .CreatedBy_Id = dr.CreatedBy
@@ -280,7 +280,7 @@ Namespace Model.Providers.Database
                 End If
                 .CheckOutDate = dr.CheckOutDate
 
-                .DocumentType = CType(dr.DocumentType, DocumentType)
+                .DocumentType = CType(dr.DocumentType, Enums.DocumentType)
                 .StatusId = dr.DocumentStatus
                 ' Any positive count of letter merge shortcuts marks the document as a merge
                 ' source.
@@ -317,7 +317,7 @@ Namespace Model.Providers.Database
                 .PublicAccess = CType(dr.PublicAccess, PublicAccess)
 
                 .LatestActiveVersion_Description = dr.LatestActiveVersion_Description
-                .DocumentDirection = CType(dr.DocumentDirection, DocumentDirection)
+                .DocumentDirection = CType(dr.DocumentDirection, Enums.DocumentDirection)
                 .PACReferenceId = dr.PACReferenceId
 
                 .LatestActiveVersion_Approved = dr.LatestActiveVersion_Approved

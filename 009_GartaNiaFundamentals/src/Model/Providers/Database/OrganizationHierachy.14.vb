@@ -164,7 +164,7 @@ Namespace Model.Providers.Database
 				.StatusId = dr.Status
 				' Converting an integer to an enum does not validate it. A value with no matching
 				' member is kept as is.
-				.DocumentType = CType(dr.Type, DocumentType)
+				.DocumentType = CType(dr.Type, Enums.DocumentType)
 				.OutlookItemKind = CType(dr.OutlookItemKind, OutlookItemKind)
 				.HasShortcut = dr.HasShortcut
 				.AgendaItemId = dr.AgendaItemId
@@ -417,7 +417,7 @@ Namespace Model.Providers.Database
 
 				.CheckOutDate = dr.CheckOutDate
 
-				.DocumentType = CType(dr.Type, DocumentType)
+				.DocumentType = CType(dr.Type, Enums.DocumentType)
 				' Overrides the usage type chosen above. It must stay after the FileId check, or
 				' it would be overwritten.
 				If (dr.Type = CInt(DocumentType.DocumentTemplate)) AndAlso (.ParentType = NodeType.Document) Then

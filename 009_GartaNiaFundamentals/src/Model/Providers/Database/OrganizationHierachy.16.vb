@@ -464,7 +464,7 @@ Partial Public Class OrganizationHierachy
             Dim documentMailListParts As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MailList.DocumentMailListPart) = MailList.DocumentMailListPart.LoadDailyMailByDocumentId(DatabaseProvider, .Id)
             If documentMailListParts IsNot Nothing AndAlso documentMailListParts.Count > 0 Then
 
-                Dim documentMailListPartsUsersOnly As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MailList.DocumentMailListPart) = MailList.DocumentMailListPart.GetAssignedUsersParts(documentMailListParts)
+                Dim documentMailListPartsUsersOnly As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MailList.DocumentMailListPart) = Global.GartaNia.Fundamentals.Model.MailList.DocumentMailListPart.GetAssignedUsersParts(documentMailListParts)
                 If documentMailListPartsUsersOnly IsNot Nothing AndAlso documentMailListPartsUsersOnly.Count > 0 Then
                     For Each part As GartaNia.Fundamentals.Model.MailList.DocumentMailListPart In documentMailListPartsUsersOnly
                         ' Each user name is followed by "; ". The trailing pair is removed below.
@@ -477,7 +477,7 @@ Partial Public Class OrganizationHierachy
 
                 ' Only one group part is taken, so the groups string holds a single display name
                 ' or stays empty.
-                Dim documentMailListPartsGroupOnly As GartaNia.Fundamentals.Model.MailList.DocumentMailListPart = MailList.DocumentMailListPart.GetAssignedGroupPart(documentMailListParts)
+                Dim documentMailListPartsGroupOnly As GartaNia.Fundamentals.Model.MailList.DocumentMailListPart = Global.GartaNia.Fundamentals.Model.MailList.DocumentMailListPart.GetAssignedGroupPart(documentMailListParts)
                 If documentMailListPartsGroupOnly IsNot Nothing Then .DailyMailGroupsString = documentMailListPartsGroupOnly.DisplayName
 
             End If

@@ -259,7 +259,7 @@ Namespace Model.Providers.Database
             Try
                 dr = New OrganizationHierachy_LoadFavouriteTemplates(OrganizationHierachy_LoadFavouriteTemplates_DR(loadOnlyPublishedTemplates, loadOnlyDocx))
                 While dr.Read
-                    Dim i As New Document(DatabaseProvider)
+                    Dim i As New HierachyItems.Organization.Document(DatabaseProvider)
                     FillProperties(i, dr)
                     tempList.Add(i)
                 End While
@@ -279,7 +279,7 @@ Namespace Model.Providers.Database
                 .ParentType = NodeType.FavouriteTemplates
                 .DisplayName = dr.Title
                 .CheckedOutToId = dr.CheckOutTo
-                .CheckedOutTo = UserInformation.LoadById(Provider, dr.CheckOutTo)
+                .CheckedOutTo = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CheckOutTo)
                 .Extension = dr.Extension
                 .Created = dr.Created
                 .CreatedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
@@ -352,7 +352,7 @@ Namespace Model.Providers.Database
             Try
                 dr = New OrganizationHierachy_LoadFavouritePhraseLibraryTemplates(OrganizationHierachy_LoadFavouritePhraseLibraryTemplates_DR())
                 While dr.Read
-                    Dim i As New Document(DatabaseProvider)
+                    Dim i As New HierachyItems.Organization.Document(DatabaseProvider)
                     FillProperties(i, dr)
                     tempList.Add(i)
                 End While
@@ -372,7 +372,7 @@ Namespace Model.Providers.Database
                 .ParentType = CType(dr.NodeType, NodeType)
                 .DisplayName = dr.Title
                 .CheckedOutToId = dr.CheckOutTo
-                .CheckedOutTo = UserInformation.LoadById(Provider, dr.CheckOutTo)
+                .CheckedOutTo = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CheckOutTo)
                 .Extension = dr.Extension
                 .Created = dr.Created
                 .CreatedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
@@ -486,7 +486,7 @@ Namespace Model.Providers.Database
                 .ParentType = CType(dr.NodeType, NodeType)
                 .DisplayName = dr.Title
                 .CheckedOutToId = dr.CheckOutTo
-                .CheckedOutTo = UserInformation.LoadById(Provider, dr.CheckOutTo)
+                .CheckedOutTo = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CheckOutTo)
                 .Extension = dr.Extension
                 .Created = dr.Created
                 .CreatedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName

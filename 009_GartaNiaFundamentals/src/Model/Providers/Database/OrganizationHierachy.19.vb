@@ -31,7 +31,7 @@ Namespace Model.Providers.Database
 
         While dr.Read()
 
-          Dim documentItem = New Document(DatabaseProvider)
+          Dim documentItem = New HierachyItems.Organization.Document(DatabaseProvider)
 
           FillProperties(documentItem, dr)
 
@@ -242,7 +242,7 @@ Namespace Model.Providers.Database
 
         While dr.Read()
 
-          Dim fileItem = New File(DatabaseProvider)
+          Dim fileItem = New HierachyItems.Organization.File(DatabaseProvider)
 
           FillProperties(fileItem, dr)
           ' Set after FillProperties so that alert entries are never flagged as shortcuts.

@@ -39,7 +39,7 @@ Namespace Model.Providers.Database
       Dim builtInFieldList As GartaNiaObjectList(Of BuiltInField) = Nothing
       ' For types without column view, explorerColumns stays an empty list, so every custom-column
       ' branch below is skipped.
-      If Explorers.ExplorerView.SupportsColumnView(type) Then
+      If Global.GartaNia.Fundamentals.Model.Explorers.ExplorerView.SupportsColumnView(type) Then
         'In this metod we detect if only builtInFields are present. If so, the fieldsExtractorCache object show be used to get information. Otherwise no extraction of information is needed.
         GetExplorerViewInformation(DatabaseProvider, explorerViewId, explorerColumns, explorerSortingColumns, fieldNameTypes, doOnlyBuiltInFieldsPresent, explorerViewRowCount, metaFieldList, builtInFieldList, False)
       End If
@@ -171,7 +171,7 @@ Namespace Model.Providers.Database
               Dim fieldValue As String
               columnType = fieldNameType.Item(fieldName.ToLower())
               If columnType = BaseFieldType.BuiltInFieldValue Then
-                fieldValue = GetSystemFieldValue(MetaForms.Field.GetBuiltInFieldEnumValueFromString(fieldName), formFolder, localOffsetHoursSummer, localOffsetHoursWinter, dateFormat, timeFormat)
+                fieldValue = GetSystemFieldValue(Global.GartaNia.Fundamentals.Model.MetaForms.Field.GetBuiltInFieldEnumValueFromString(fieldName), formFolder, localOffsetHoursSummer, localOffsetHoursWinter, dateFormat, timeFormat)
               Else
                 fieldValue = String.Empty
               End If
@@ -218,7 +218,7 @@ Namespace Model.Providers.Database
               Dim fieldValue As String
               columnType = fieldNameType.Item(fieldName.ToLower())
               If columnType = BaseFieldType.BuiltInFieldValue Then
-                fieldValue = GetSystemFieldValue(MetaForms.Field.GetBuiltInFieldEnumValueFromString(fieldName), formFolder, localOffsetHoursSummer, localOffsetHoursWinter, dateFormat, timeFormat)
+                fieldValue = GetSystemFieldValue(Global.GartaNia.Fundamentals.Model.MetaForms.Field.GetBuiltInFieldEnumValueFromString(fieldName), formFolder, localOffsetHoursSummer, localOffsetHoursWinter, dateFormat, timeFormat)
               Else
                 fieldValue = String.Empty
               End If

@@ -57,8 +57,8 @@ Namespace Model.Providers.Database
                 Dim dataReadFromCustomDataAlreadyExecuted As Boolean = False
 
                 Dim fieldExtractor As FieldExtractor
-                Dim currentDocumentRuleConditionEvaluator As Explorers.ConditionEvaluator = Nothing
-                Dim currentFileRuleConditionEvaluator As Explorers.ConditionEvaluator = Nothing
+                Dim currentDocumentRuleConditionEvaluator As GartaNia.Fundamentals.Model.Explorers.ConditionEvaluator = Nothing
+                Dim currentFileRuleConditionEvaluator As GartaNia.Fundamentals.Model.Explorers.ConditionEvaluator = Nothing
 
                 Dim isFieldFolder As Boolean = Not fileFolder Is Nothing
                 Dim isOUFolder As Boolean = Not ouFolder Is Nothing
@@ -160,21 +160,21 @@ Namespace Model.Providers.Database
                         Else
                             ' When no built-in field list is supplied, the full system field list
                             ' is used instead.
-                            builtInFieldTypes = Explorers.ExplorerCellFormattingRule.GetAvailabelSystemFieldList()
+                            builtInFieldTypes = Global.GartaNia.Fundamentals.Model.Explorers.ExplorerCellFormattingRule.GetAvailabelSystemFieldList()
                         End If
 
                         ' Document takes precedence over file when both are passed.
                         If Not document Is Nothing AndAlso currentDocumentRuleConditionEvaluator Is Nothing Then
                             currentDocumentRuleConditionEvaluator = GartaNia.Fundamentals.Model.Explorers.ConditionEvaluator.Create(databaseProvider, doc,
                                                                                 localOffsetHoursSummer, localOffsetHoursWinter,
-                                                                                fieldExtractor, builtInFieldTypes, Explorers.ExplorerCellFormattingRule.GetAvailabelBaseFieldTypeList, customFieldsRawValueSummary)
+                                                                                fieldExtractor, builtInFieldTypes, Global.GartaNia.Fundamentals.Model.Explorers.ExplorerCellFormattingRule.GetAvailabelBaseFieldTypeList, customFieldsRawValueSummary)
                         ElseIf Not document Is Nothing AndAlso Not currentDocumentRuleConditionEvaluator Is Nothing Then
                             currentDocumentRuleConditionEvaluator.UpdateConditionEvaluatorObjectInfo(
                                 doc, localOffsetHoursSummer, localOffsetHoursWinter, fieldExtractor, customFieldsRawValueSummary)
                         ElseIf Not file Is Nothing AndAlso currentFileRuleConditionEvaluator Is Nothing Then
                             currentFileRuleConditionEvaluator = GartaNia.Fundamentals.Model.Explorers.ConditionEvaluator.Create(databaseProvider, f,
                                                                                 localOffsetHoursSummer, localOffsetHoursWinter,
-                                                                                fieldExtractor, builtInFieldTypes, Explorers.ExplorerCellFormattingRule.GetAvailabelBaseFieldTypeList, customFieldsRawValueSummary)
+                                                                                fieldExtractor, builtInFieldTypes, Global.GartaNia.Fundamentals.Model.Explorers.ExplorerCellFormattingRule.GetAvailabelBaseFieldTypeList, customFieldsRawValueSummary)
                         ElseIf Not file Is Nothing AndAlso Not currentFileRuleConditionEvaluator Is Nothing Then
                             currentFileRuleConditionEvaluator.UpdateConditionEvaluatorObjectInfo(
                                 f, localOffsetHoursSummer, localOffsetHoursWinter, fieldExtractor, customFieldsRawValueSummary)
@@ -202,7 +202,7 @@ Namespace Model.Providers.Database
                             If type = BaseFieldType.BuiltInField Then
 
                                 stringPartResponse = GetSystemFieldValue(
-                                    MetaForms.Field.GetBuiltInFieldEnumValueFromString(stroka),
+                                    Global.GartaNia.Fundamentals.Model.MetaForms.Field.GetBuiltInFieldEnumValueFromString(stroka),
                                     document, file, fileFolder, ouFolder, localOffsetHoursSummer, localOffsetHoursWinter,
                                     dateFormat, timeFormat, databaseProvider, customFieldsSummary)
 
@@ -238,7 +238,7 @@ Namespace Model.Providers.Database
                                             ' The item's stored CustomData string is passed only
                                             ' when useExistingCustomData is True; otherwise
                                             ' String.Empty is passed.
-                                            Dim customFieldsFromData As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ObjectCustomFieldValue) = Explorers.ObjectCustomFieldValue.ExtractByObjectId(databaseProvider, customFieldId, customFieldTableId, loadCustomField, If(useExistingCustomData = True, customDataString, String.Empty))
+                                            Dim customFieldsFromData As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ObjectCustomFieldValue) = Global.GartaNia.Fundamentals.Model.Explorers.ObjectCustomFieldValue.ExtractByObjectId(databaseProvider, customFieldId, customFieldTableId, loadCustomField, If(useExistingCustomData = True, customDataString, String.Empty))
                                             dataReadFromCustomDataAlreadyExecuted = True
 
                                             If Not customFieldsFromData Is Nothing Then
@@ -413,7 +413,7 @@ Namespace Model.Providers.Database
                                     onlyDateFieldsPresent = False
                                 End If
 
-                                If MetaForms.Field.IsKindOfPicker(fieldType) Then
+                                If Global.GartaNia.Fundamentals.Model.MetaForms.Field.IsKindOfPicker(fieldType) Then
                                     pickersPresent = True
                                 End If
 
@@ -521,7 +521,7 @@ Namespace Model.Providers.Database
                 .DocumentType = dr.Type
                 ' Reads ParentType set above, so that assignment must stay before this check.
                 ' Otherwise the usage type stays Document.
-                If dr.Type = DocumentType.MergeSourceTemplate AndAlso .ParentType = NodeType.Document Then
+                If dr.Type = Global.GartaNia.Fundamentals.Enums.DocumentType.MergeSourceTemplate AndAlso .ParentType = NodeType.Document Then
                     .DocumentUsageType = HierachyItems.Organization.Document.DocumentUsageTypes.MergeSourceTemplate
                 End If
 

@@ -422,7 +422,7 @@ Namespace Model.Providers.Database
             If emailGroup = EmailGroupType.Undefined Then
                 ' DirectCast throws InvalidCastException if the loaded setting is not a
                 ' DropDownValueNew.
-                Dim rikSortingType = DirectCast(GartaNia.Fundamentals.Model.Setting.Setting.LoadBySettingId(DatabaseProvider, SettingEnum.OrganizationHierachy_DocumentSortingLogic), Setting.DropDownValueNew)(TypeSetting.UserSetting)
+                Dim rikSortingType = DirectCast(GartaNia.Fundamentals.Model.Setting.Setting.LoadBySettingId(DatabaseProvider, SettingEnum.OrganizationHierachy_DocumentSortingLogic), GartaNia.Fundamentals.Model.Setting.DropDownValueNew)(TypeSetting.UserSetting)
 
                 Dim parentSortOrder = ListSortDirection.Ascending
                 If parentType = NodeType.File Then

@@ -860,7 +860,7 @@ Namespace Model.Providers.Database
       ''' </summary>
       Public ReadOnly Property DocumentDirection As DocumentDirection
         Get
-          Return CType(GartaNiaDB.GetInteger(_DocumentDirection), DocumentDirection)
+          Return CType(GartaNiaDB.GetInteger(_DocumentDirection), Enums.DocumentDirection)
         End Get
       End Property
 

@@ -113,7 +113,7 @@ Namespace Model.Providers.Database
 							builtInFieldList = New GartaNiaObjectList(Of Enums.Designer.BuiltInField)
 						End If
 						For Each fieldName In fieldNameList
-							Dim biField = MetaForms.Field.GetBuiltInFieldEnumValueFromString(fieldName)
+							Dim biField = Global.GartaNia.Fundamentals.Model.MetaForms.Field.GetBuiltInFieldEnumValueFromString(fieldName)
 							If biField <> GartaNia.Fundamentals.Enums.Designer.BuiltInField.Undefined Then
 								If Not builtInFieldList.Contains(biField) Then
 									builtInFieldList.Add(biField)

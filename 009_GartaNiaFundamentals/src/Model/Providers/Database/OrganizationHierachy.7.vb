@@ -270,7 +270,7 @@ Namespace Model.Providers.Database
                     ElseIf explorerViewId = 0 OrElse onlyRootElements Then
 
                         If (parentType = Enums.NodeType.Organization) Then
-                            Dim fileSortList = File.GetSortingOrder(DatabaseProvider, parentId)
+                            Dim fileSortList = Global.GartaNia.Fundamentals.Model.File.GetSortingOrder(DatabaseProvider, parentId)
 
                         End If
                         returnList.SortingType = SortingType
@@ -346,7 +346,7 @@ Namespace Model.Providers.Database
             Try
                 dr = New OrganizationHierachy_LoadTemplatesByTitle(OrganizationHierachy_LoadTemplatesByTitle_DR(searchFor))
                 While dr.Read
-                    Dim doc = New Document(DatabaseProvider)
+                    Dim doc = New HierachyItems.Organization.Document(DatabaseProvider)
                     Me.FillProperties(doc, dr)
                     returnList.Add(doc)
                 End While

@@ -31,7 +31,7 @@ Namespace Model.Providers.Database
               result.Add(doc)
 
             Case Enums.NodeType.TemplateFolder, Enums.NodeType.TemplateTree
-              Dim folder As TemplateFolder = New TemplateFolder(DatabaseProvider)
+              Dim folder As HierachyItems.Organization.TemplateFolder = New HierachyItems.Organization.TemplateFolder(DatabaseProvider)
               FillProperties(folder, data)
               result.Add(folder)
           End Select
@@ -247,7 +247,7 @@ Namespace Model.Providers.Database
         Case Enums.Designer.BuiltInField.Created
           ' The stored time is shifted by the summer or winter offset before formatting. The
           ' result is the date text, one space, then the time text.
-          Dim _datetime As Date = Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.AddLocalOffsetHours(OU.Created, localOffsetHoursSummer, localOffsetHoursWinter)
+          Dim _datetime As Date = Global.GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.AddLocalOffsetHours(OU.Created, localOffsetHoursSummer, localOffsetHoursWinter)
           ' No format provider is passed, so the current thread culture formats both parts, not
           ' cultureName.
           Return _datetime.ToString(dateFormat) & " " & _datetime.ToString(timeFormat)
@@ -256,7 +256,7 @@ Namespace Model.Providers.Database
         Case Enums.Designer.BuiltInField.Description
           Return OU.Description
         Case Enums.Designer.BuiltInField.LastEdited
-          Dim _datetime As Date = Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.AddLocalOffsetHours(OU.LastEdited, localOffsetHoursSummer, localOffsetHoursWinter)
+          Dim _datetime As Date = Global.GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.AddLocalOffsetHours(OU.LastEdited, localOffsetHoursSummer, localOffsetHoursWinter)
           Return _datetime.ToString(dateFormat) & " " & _datetime.ToString(timeFormat)
         Case Enums.Designer.BuiltInField.LastEditedBy
           Return OU.LastEditedBy_Name
@@ -286,14 +286,14 @@ Namespace Model.Providers.Database
                                                 timeFormat As String) As String
       Select Case enumValue
         Case Enums.Designer.BuiltInField.Created
-          Dim _datetime As Date = Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.AddLocalOffsetHours(formFolder.Created, localOffsetHoursSummer, localOffsetHoursWinter)
+          Dim _datetime As Date = Global.GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.AddLocalOffsetHours(formFolder.Created, localOffsetHoursSummer, localOffsetHoursWinter)
           Return _datetime.ToString(dateFormat) & " " & _datetime.ToString(timeFormat)
         Case Enums.Designer.BuiltInField.CreatedBy
           Return formFolder.CreatedBy_Name
         Case Enums.Designer.BuiltInField.Description
           Return formFolder.Description
         Case Enums.Designer.BuiltInField.LastEdited
-          Dim _datetime As Date = Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.AddLocalOffsetHours(formFolder.LastEdited, localOffsetHoursSummer, localOffsetHoursWinter)
+          Dim _datetime As Date = Global.GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.AddLocalOffsetHours(formFolder.LastEdited, localOffsetHoursSummer, localOffsetHoursWinter)
           Return _datetime.ToString(dateFormat) & " " & _datetime.ToString(timeFormat)
         Case Enums.Designer.BuiltInField.LastEditedBy
           Return formFolder.LastEditedBy_Name
@@ -320,14 +320,14 @@ Namespace Model.Providers.Database
                                                 timeFormat As String) As String
       Select Case enumValue
         Case Enums.Designer.BuiltInField.Created
-          Dim _datetime As Date = Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.AddLocalOffsetHours(formData.Created, localOffsetHoursSummer, localOffsetHoursWinter)
+          Dim _datetime As Date = Global.GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.AddLocalOffsetHours(formData.Created, localOffsetHoursSummer, localOffsetHoursWinter)
           Return _datetime.ToString(dateFormat) & " " & _datetime.ToString(timeFormat)
         Case Enums.Designer.BuiltInField.CreatedBy
           Return formData.CreatedBy_Name
         Case Enums.Designer.BuiltInField.Description
           Return formData.Description
         Case Enums.Designer.BuiltInField.LastEdited
-          Dim _datetime As Date = Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.AddLocalOffsetHours(formData.LastEdited, localOffsetHoursSummer, localOffsetHoursWinter)
+          Dim _datetime As Date = Global.GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.AddLocalOffsetHours(formData.LastEdited, localOffsetHoursSummer, localOffsetHoursWinter)
           Return _datetime.ToString(dateFormat) & " " & _datetime.ToString(timeFormat)
         Case Enums.Designer.BuiltInField.LastEditedBy
           Return formData.LastEditedBy_Name
@@ -354,14 +354,14 @@ Namespace Model.Providers.Database
                                                 timeFormat As String) As String
       Select Case enumValue
         Case Enums.Designer.BuiltInField.Created
-          Dim _datetime As Date = Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.AddLocalOffsetHours(OUFolder.Created, localOffsetHoursSummer, localOffsetHoursWinter)
+          Dim _datetime As Date = Global.GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.AddLocalOffsetHours(OUFolder.Created, localOffsetHoursSummer, localOffsetHoursWinter)
           Return _datetime.ToString(dateFormat) & " " & _datetime.ToString(timeFormat)
         Case Enums.Designer.BuiltInField.CreatedBy
           Return OUFolder.CreatedBy_Name
         Case Enums.Designer.BuiltInField.Description
           Return OUFolder.Description
         Case Enums.Designer.BuiltInField.LastEdited
-          Dim _datetime As Date = Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.AddLocalOffsetHours(OUFolder.LastEdited, localOffsetHoursSummer, localOffsetHoursWinter)
+          Dim _datetime As Date = Global.GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.AddLocalOffsetHours(OUFolder.LastEdited, localOffsetHoursSummer, localOffsetHoursWinter)
           Return _datetime.ToString(dateFormat) & " " & _datetime.ToString(timeFormat)
         Case Enums.Designer.BuiltInField.LastEditedBy
           Return OUFolder.LastEditedBy_Name

@@ -187,7 +187,7 @@ Namespace Model.Providers.Database
                 .ParentType = dr.NodeType 'e.g type = File = 3
                 .DisplayName = dr.Title
                 .CheckedOutToId = dr.CheckOutTo
-                .CheckedOutTo = UserInformation.LoadById(Me.Provider, dr.CheckOutTo)
+                .CheckedOutTo = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.CheckOutTo)
                 .Extension = dr.Extension
                 .Created = dr.Created
                 .CreatedBy_Name = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.CreatedBy, dr.CreatedBy_Name).DisplayName
@@ -270,7 +270,7 @@ Namespace Model.Providers.Database
                 .DailyMailGroupsString = String.Empty
                 Dim dailyMailLists As Fundamentals.Model.GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MailList.DocumentMailListPart) = MailList.DocumentMailListPart.LoadDailyMailByDocumentId(Me.DatabaseProvider, .Id)
                 If dailyMailLists IsNot Nothing AndAlso dailyMailLists.Count > 0 Then
-                    Dim userDailyMailLists As Fundamentals.Model.GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MailList.DocumentMailListPart) = MailList.DocumentMailListPart.GetAssignedUsersParts(dailyMailLists)
+                    Dim userDailyMailLists As Fundamentals.Model.GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MailList.DocumentMailListPart) = Global.GartaNia.Fundamentals.Model.MailList.DocumentMailListPart.GetAssignedUsersParts(dailyMailLists)
                     If userDailyMailLists IsNot Nothing AndAlso userDailyMailLists.Count > 0 Then
                         ' Each user name gets "; " appended and the final two characters are cut
                         ' afterwards. Example: "A; B; " becomes "A; B". With no assigned users the
@@ -281,7 +281,7 @@ Namespace Model.Providers.Database
                         If .DailyMailUsersString.Length > 2 Then .DailyMailUsersString = .DailyMailUsersString.Substring(0, .DailyMailUsersString.Length - 2).Trim()
                     End If
                     ' Only one group part is shown; GetAssignedGroupPart decides which one.
-                    Dim groupDailyMailList As Fundamentals.Model.MailList.DocumentMailListPart = MailList.DocumentMailListPart.GetAssignedGroupPart(dailyMailLists)
+                    Dim groupDailyMailList As Fundamentals.Model.MailList.DocumentMailListPart = Global.GartaNia.Fundamentals.Model.MailList.DocumentMailListPart.GetAssignedGroupPart(dailyMailLists)
                     If groupDailyMailList IsNot Nothing Then
                         .DailyMailGroupsString = groupDailyMailList.DisplayName
                     End If

@@ -128,9 +128,9 @@ Namespace Model.Providers.Database
                 Do While dr.Read
 
                     If dr.PartTableId = TableId.Company Then 'Company
-                        dl = New CompanyPart(Provider)
-                        CType(dl, CompanyPart).Disabled = CBool(dr.Disabled)
-                        CType(dl, CompanyPart).SynchronizeSource = dr.SynchronizeSource
+                        dl = New Model.Part.CompanyPart(Provider)
+                        CType(dl, Model.Part.CompanyPart).Disabled = CBool(dr.Disabled)
+                        CType(dl, Model.Part.CompanyPart).SynchronizeSource = dr.SynchronizeSource
                         c = GartaNia.Fundamentals.Model.AddressBook.Company.Create(Provider)
                         c.Disabled = CBool(dr.Disabled)
                         c.DisplayName = dr.DisplayName
@@ -142,7 +142,7 @@ Namespace Model.Providers.Database
                         c.UrlAddress = dr.UrlAddress
                         c.ShortcutContactTypeList = dr.ShortcutContactTypeList
                         CType(c, Fundamentals.Model.AddressBook.Company).CVR = dr.CVR
-                        CType(dl, CompanyPart).CVR = dr.CVR
+                        CType(dl, Model.Part.CompanyPart).CVR = dr.CVR
                         c.Language = dr.Language
                         CType(c, Fundamentals.Model.AddressBook.Company).ValidationType = dr.ValidationType
                         c.Localization = dr.Localization
@@ -159,7 +159,7 @@ Namespace Model.Providers.Database
                         ' A non-positive PrimaryAddressId leaves PrimaryAddress unset on both the
                         ' contact and the part.
                         If dr.PrimaryAddressId > 0 Then
-                            Dim primaryAddress As New Users.Address(DatabaseProvider)
+                            Dim primaryAddress As New GartaNia.Fundamentals.Model.Users.Address(DatabaseProvider)
                             primaryAddress.AddressId = dr.PrimaryAddressId
                             primaryAddress.AddressTypeId = dr.PrimaryAddressTypeId
                             primaryAddress.City = dr.PrimaryAddressCity
@@ -172,24 +172,24 @@ Namespace Model.Providers.Database
                             primaryAddress.ZipCode = dr.PrimaryAddressZipCode
 
                             c.PrimaryAddress = primaryAddress
-                            CType(dl, CompanyPart).PrimaryAddress = primaryAddress
+                            CType(dl, Model.Part.CompanyPart).PrimaryAddress = primaryAddress
                         End If
 
-                        CType(dl, CompanyPart)(True) = c
+                        CType(dl, Model.Part.CompanyPart)(True) = c
                     ElseIf dr.PartTableId = TableId.Person Then 'Person
-                        dl = New PersonPart(Provider)
+                        dl = New Model.Part.PersonPart(Provider)
                         ' Runs one extra lookup for every person row.
-                        Dim primaryCompany = AddressBook.Contact.LoadPrimaryCompanyByPersonId(CType(Provider, Providers.Database.Provider), dr.PartRecordId, False)
+                        Dim primaryCompany = GartaNia.Fundamentals.Model.AddressBook.Contact.LoadPrimaryCompanyByPersonId(CType(Provider, Providers.Database.Provider), dr.PartRecordId, False)
                         If primaryCompany IsNot Nothing Then
-                            CType(dl, PersonPart).PrimaryCompany = primaryCompany
-                            CType(dl, PersonPart).ShortcutContactTypeList = CType(dl, PersonPart).PrimaryCompany.ShortcutContactTypeList
+                            CType(dl, Model.Part.PersonPart).PrimaryCompany = primaryCompany
+                            CType(dl, Model.Part.PersonPart).ShortcutContactTypeList = CType(dl, Model.Part.PersonPart).PrimaryCompany.ShortcutContactTypeList
                         Else
                             ' With no primary company an empty company is used, so reading
                             ' CompanyName below never goes through Nothing.
-                            CType(dl, PersonPart).PrimaryCompany = GartaNia.Fundamentals.Model.AddressBook.Company.Create(Provider)
+                            CType(dl, Model.Part.PersonPart).PrimaryCompany = GartaNia.Fundamentals.Model.AddressBook.Company.Create(Provider)
                         End If
-                        CType(dl, PersonPart).CompanyName = CType(dl, PersonPart).PrimaryCompany.DisplayName
-                        CType(dl, PersonPart).Disabled = CBool(dr.Disabled)
+                        CType(dl, Model.Part.PersonPart).CompanyName = CType(dl, Model.Part.PersonPart).PrimaryCompany.DisplayName
+                        CType(dl, Model.Part.PersonPart).Disabled = CBool(dr.Disabled)
                         c = GartaNia.Fundamentals.Model.AddressBook.Person.Create(Provider)
                         c.Disabled = CBool(dr.Disabled)
                         c.DisplayName = dr.DisplayName
@@ -203,15 +203,15 @@ Namespace Model.Providers.Database
                         c.Localization = dr.Localization
                         ' CPR is stored encrypted and decrypted here. It must be set before the
                         ' With block, which copies it to the person.
-                        CType(dl, PersonPart).CPR = Functions.Password.DecryptData(dr.CPR)
-                        CType(dl, PersonPart).SynchronizeSource = dr.SynchronizeSource
+                        CType(dl, Model.Part.PersonPart).CPR = Functions.Password.DecryptData(dr.CPR)
+                        CType(dl, Model.Part.PersonPart).SynchronizeSource = dr.SynchronizeSource
 
                         With CType(c, Fundamentals.Model.AddressBook.Person)
                             .FirstName = dr.FirstName
                             .LastName = dr.LastName
-                            .PrimaryCompany = CType(dl, PersonPart).PrimaryCompany
-                            .CompanyName = CType(dl, PersonPart).CompanyName
-                            .CPR = CType(dl, PersonPart).CPR
+                            .PrimaryCompany = CType(dl, Model.Part.PersonPart).PrimaryCompany
+                            .CompanyName = CType(dl, Model.Part.PersonPart).CompanyName
+                            .CPR = CType(dl, Model.Part.PersonPart).CPR
                         End With
 
                         If loadAllData Then
@@ -222,7 +222,7 @@ Namespace Model.Providers.Database
                         End If
 
                         If dr.PrimaryAddressId > 0 Then
-                            Dim primaryAddress As New Users.Address(DatabaseProvider)
+                            Dim primaryAddress As New GartaNia.Fundamentals.Model.Users.Address(DatabaseProvider)
                             primaryAddress.AddressId = dr.PrimaryAddressId
                             primaryAddress.AddressTypeId = dr.PrimaryAddressTypeId
                             primaryAddress.City = dr.PrimaryAddressCity
@@ -235,10 +235,10 @@ Namespace Model.Providers.Database
                             primaryAddress.ZipCode = dr.PrimaryAddressZipCode
 
                             c.PrimaryAddress = primaryAddress
-                            CType(dl, PersonPart).PrimaryAddress = primaryAddress
+                            CType(dl, Model.Part.PersonPart).PrimaryAddress = primaryAddress
                         End If
 
-                        CType(dl, PersonPart)(True) = CType(c, Fundamentals.Model.AddressBook.Person)
+                        CType(dl, Model.Part.PersonPart)(True) = CType(c, Fundamentals.Model.AddressBook.Person)
                     ElseIf dr.PartTableId = TableId.Users Then ' part is user
                         dl = New UserPart(Provider)
                         CType(dl, UserPart).Disabled = dr.Disabled
@@ -246,7 +246,7 @@ Namespace Model.Providers.Database
                         CType(dl, UserPart).LastName = dr.LastName
                         CType(dl, UserPart).SynchronizeSource = dr.SynchronizeSource
                         If dr.PrimaryAddressId > 0 Then
-                            Dim primaryAddress As New Users.Address(DatabaseProvider)
+                            Dim primaryAddress As New GartaNia.Fundamentals.Model.Users.Address(DatabaseProvider)
                             primaryAddress.AddressId = dr.PrimaryAddressId
                             primaryAddress.AddressTypeId = dr.PrimaryAddressTypeId
                             primaryAddress.City = dr.PrimaryAddressCity
@@ -276,7 +276,7 @@ Namespace Model.Providers.Database
                         dl.PartTableId = dr.PartTableId
                         dl.PartRecordId = dr.PartRecordId
                         If dr.PartTableId = TableId.Company OrElse dr.PartTableId = TableId.Person Then
-                            dl.FormattedDisplayName = AddressBook.Contact.GetDisplayNameAccordingToPattern(c, "")
+                            dl.FormattedDisplayName = Global.GartaNia.Fundamentals.Model.AddressBook.Contact.GetDisplayNameAccordingToPattern(c, "")
                         End If
                         dl.DisplayName = dr.DisplayName
                         dl.FormFieldId = dr.FormFieldId
@@ -301,8 +301,8 @@ Namespace Model.Providers.Database
                         dl.AddressTypeId = dr.AddressTypeId
                         dl.AddressSourceContactId = dr.AddressSourceContactId
 
-                        If TypeOf dl Is CompanyPart Then
-                            Dim virtualCompanyPart = CType(dl, CompanyPart)
+                        If TypeOf dl Is Model.Part.CompanyPart Then
+                            Dim virtualCompanyPart = CType(dl, Model.Part.CompanyPart)
                             If virtualCompanyPart.IsVirtualPart Then
                                 ' populate the contact object from the virtual part in order for the primary company to have email addresses and phone lists,
                                 'so that functions such as 'CopyPartEmailsToPerson' can access this info
@@ -323,8 +323,8 @@ Namespace Model.Providers.Database
                         If loadContactData Then
                             ' Empty lists are set first, so both are non-Nothing even when
                             ' PartRecordId is not positive.
-                            dl.EmailAddresses = New GartaNiaObjectList(Of Users.EmailAddress)
-                            dl.Phones = New GartaNiaObjectList(Of Users.Phone)
+                            dl.EmailAddresses = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Users.EmailAddress)
+                            dl.Phones = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Users.Phone)
 
                             If dr.PartRecordId > 0 Then
                                 dl.EmailAddresses = DatabaseProvider.EmailAddress.LoadByParent(dr.PartTableId, dr.PartRecordId, False)
@@ -678,13 +678,13 @@ Namespace Model.Providers.Database
                 dr = New LoadByIdListFieldNameListDR(LoadByIdListFieldNameList_DR(tableId, idList, fieldList))
                 Do While dr.Read
                     If dr.PartTableId = TableId.Company Then 'Company
-                        dl = New CompanyPart(Provider)
+                        dl = New Model.Part.CompanyPart(Provider)
                         c = GartaNia.Fundamentals.Model.AddressBook.Company.Create(Provider)
                         c.DisplayName = dr.DisplayName
                         c.ContactId = dr.PartRecordId
-                        CType(dl, CompanyPart)(True) = c
+                        CType(dl, Model.Part.CompanyPart)(True) = c
                     ElseIf dr.PartTableId = TableId.Person Then 'Person
-                        dl = New PersonPart(Provider)
+                        dl = New Model.Part.PersonPart(Provider)
                         c = GartaNia.Fundamentals.Model.AddressBook.Person.Create(Provider)
                         c.DisplayName = dr.DisplayName
                         c.ContactId = dr.PartRecordId
@@ -692,7 +692,7 @@ Namespace Model.Providers.Database
                             .FirstName = dr.FirstName
                             .LastName = dr.LastName
                         End With
-                        CType(dl, PersonPart)(True) = CType(c, Fundamentals.Model.AddressBook.Person)
+                        CType(dl, Model.Part.PersonPart)(True) = CType(c, Fundamentals.Model.AddressBook.Person)
                     ElseIf dr.PartTableId = TableId.Users Then ' part is user
                         dl = New UserPart(Provider)
                         CType(dl, UserPart).FirstName = dr.FirstName
@@ -707,7 +707,7 @@ Namespace Model.Providers.Database
                         dl.PartTableId = dr.PartTableId
                         dl.PartRecordId = dr.PartRecordId
                         If dr.PartTableId = TableId.Company OrElse dr.PartTableId = TableId.Person Then
-                            dl.FormattedDisplayName = AddressBook.Contact.GetDisplayNameAccordingToPattern(c, "")
+                            dl.FormattedDisplayName = Global.GartaNia.Fundamentals.Model.AddressBook.Contact.GetDisplayNameAccordingToPattern(c, "")
                         End If
                         dl.DisplayName = dr.DisplayName
                         dl.FormFieldId = dr.FormFieldId
@@ -986,7 +986,7 @@ Namespace Model.Providers.Database
                 End If
                 ' The parent file's parts are handed down so that deselecting a virtual company on
                 ' the document does not delete an address-book contact the file still uses.
-                Dim previousFileParts = AddressBook.Contact.LoadPartsByParent(Provider, doc.FileId, Enums.TableId.Files, False)
+                Dim previousFileParts = GartaNia.Fundamentals.Model.AddressBook.Contact.LoadPartsByParent(Provider, doc.FileId, Enums.TableId.Files, False)
                 SaveList(doc.Id, Enums.TableId.Documents, doc.Parts(False, False, False), parentParts, previousFileParts, saveVirtualCompany)
 
                 ' Only CopyAndReplace and CopyAndAddMissing copy parts; NoCopy and any other value
@@ -1026,8 +1026,8 @@ Namespace Model.Providers.Database
                 Dim entryData = GetDifferencesFromPartsPickers(parentParts, usr.Parts(False), String.Empty, 0)
                 LogPartChanges(entryData, entryDataId, usr.UserId, Enums.TableId.Users, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.EditProperties, logEntryId, userId)
                 SaveList(usr.UserId, Enums.TableId.Users, usr.Parts(False))
-            ElseIf TypeOf [object] Is Notification.TaskNotification Then
-                Dim task As Notification.TaskNotification = CType([object], Notification.TaskNotification)
+            ElseIf TypeOf [object] Is GartaNia.Fundamentals.Model.Notification.TaskNotification Then
+                Dim task As GartaNia.Fundamentals.Model.Notification.TaskNotification = CType([object], GartaNia.Fundamentals.Model.Notification.TaskNotification)
                 Dim parentParts = DatabaseProvider.Part.LoadByParent(recordId:=task.NotificationId, tableId:=Enums.TableId.TaskNotifications, loadAllData:=False, loadContactData:=False)
                 Dim entryData = GetDifferencesFromPartsPickers(parentParts, task.Parts(False), applicationName, sourceId)
                 LogPartChanges(entryData, entryDataId, task.NotificationId, Enums.TableId.TaskNotifications, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.EditProperties, logEntryId, userId)
@@ -1061,7 +1061,7 @@ Namespace Model.Providers.Database
                         userId = DatabaseProvider.UserId
                     End If
 
-                    Log.LogEntry.Log(Provider, recordId, tableId, userId,
+                    GartaNia.Fundamentals.Model.Log.LogEntry.Log(Provider, recordId, tableId, userId,
                                   actionId, "", entryData, 0)
                 End If
             End If
@@ -1075,16 +1075,16 @@ Namespace Model.Providers.Database
 
             For Each newPart In newParts
                 If saveVirtualCompany Then
-                    If TypeOf newPart Is CompanyPart Then
-                        If CType(newPart, CompanyPart).IsVirtualPart Then
+                    If TypeOf newPart Is Model.Part.CompanyPart Then
+                        If CType(newPart, Model.Part.CompanyPart).IsVirtualPart Then
                             ' A virtual company is saved to the address book first, so
                             ' newPart.PartRecordId points at the stored contact before the part
                             ' row is written. If that save throws, the exception is swallowed and
                             ' this part is not saved at all, while the rest of the list continues.
                             Try
-                                Dim tmpCompany = CType(newPart, CompanyPart)(True)
-                                If TypeOf tmpCompany Is AddressBook.Company Then
-                                    With CType(tmpCompany, AddressBook.Company)
+                                Dim tmpCompany = CType(newPart, Model.Part.CompanyPart)(True)
+                                If TypeOf tmpCompany Is GartaNia.Fundamentals.Model.AddressBook.Company Then
+                                    With CType(tmpCompany, GartaNia.Fundamentals.Model.AddressBook.Company)
                                         If .IsEdited OrElse .IsNewObject Then
                                             newPart.PartRecordId = tmpCompany.Save(True, True, "", Integer.MinValue, CallerSource.General)
                                         End If
@@ -1132,8 +1132,8 @@ Namespace Model.Providers.Database
                             DatabaseProvider.Part.Delete(currItem.PartId)
 
                             'If virtual company part is being deleted, remove its corresponding record from the address book (if its present in the parent object's parts list)
-                            If TypeOf currItem Is CompanyPart Then
-                                If CType(currItem, CompanyPart).IsVirtualPart Then
+                            If TypeOf currItem Is Model.Part.CompanyPart Then
+                                If CType(currItem, Model.Part.CompanyPart).IsVirtualPart Then
                                     ' The address-book contact behind a deselected virtual company
                                     ' is deleted only when parentParts has no part with the same
                                     ' table, record and picker. Files pass Nothing here, so for
@@ -1306,23 +1306,23 @@ Namespace Model.Providers.Database
                 dr = New LoadByEmailListDR(LoadByEmailListDR_DR(emailList))
                 Do While dr.Read
                     If dr.TableId = TableId.Company Then 'Company
-                        pr = New CompanyPart(Provider)
+                        pr = New Model.Part.CompanyPart(Provider)
                         c = GartaNia.Fundamentals.Model.AddressBook.Company.Create(Provider)
                         c.DisplayName = dr.DisplayName
                         c.ContactId = dr.Id
-                        CType(pr, CompanyPart)(True) = c
-                        CType(pr, CompanyPart).DisplayName = dr.DisplayName
+                        CType(pr, Model.Part.CompanyPart)(True) = c
+                        CType(pr, Model.Part.CompanyPart).DisplayName = dr.DisplayName
                     ElseIf dr.TableId = TableId.Person Then 'Person
-                        pr = New PersonPart(Provider)
+                        pr = New Model.Part.PersonPart(Provider)
                         c = GartaNia.Fundamentals.Model.AddressBook.Person.Create(Provider)
                         c.DisplayName = dr.DisplayName
                         c.ContactId = dr.Id
-                        With CType(c, AddressBook.Person)
+                        With CType(c, GartaNia.Fundamentals.Model.AddressBook.Person)
                             .FirstName = dr.FirstName
                             .LastName = dr.LastName
                         End With
-                        CType(pr, PersonPart)(True) = CType(c, AddressBook.Person)
-                        CType(pr, PersonPart).DisplayName = dr.DisplayName
+                        CType(pr, Model.Part.PersonPart)(True) = CType(c, GartaNia.Fundamentals.Model.AddressBook.Person)
+                        CType(pr, Model.Part.PersonPart).DisplayName = dr.DisplayName
                     ElseIf dr.TableId = TableId.Users Then ' part is user
                         pr = New UserPart(Provider)
                         CType(pr, UserPart).FirstName = dr.FirstName

@@ -32,28 +32,28 @@ Namespace Model.Providers.Database
         ''' </summary>
         Private Function GetRestrictedFunctions() As System.Collections.ArrayList
             Return New Collections.ArrayList From {
-            [Function].Document_View,
-            [Function].Document_Create,
-            [Function].Document_Move,
-            [Function].Document_Delete,
-            [Function].Document_DeleteCreated,
-            [Function].Document_UndoCheckOutOfAnotherUser,
-            [Function].Document_CheckOut,
-            [Function].Document_VersionOverwriteOwnMinor,
-            [Function].Document_VersionOverwriteOtherMinor,
-            [Function].Document_VersionOverwriteOwnMajor,
-            [Function].Document_VersionOverwriteOtherMajor,
-            [Function].Document_VersionRollBack,
-            [Function].Document_VersionDraft,
-            [Function].Document_VersionPublish,
-            [Function].Document_VersionUnpublish,
-            [Function].Document_ShowOthersUnpublishedDocuments,
-            [Function].Document_SaveDocument,
-            [Function].Template_Edit,
-            [Function].Template_Delete,
-            [Function].Template_Create,
-            [Function].Template_View,
-            [Function].Template_Move
+            GartaNia.Fundamentals.Enums.Function.Document_View,
+            GartaNia.Fundamentals.Enums.Function.Document_Create,
+            GartaNia.Fundamentals.Enums.Function.Document_Move,
+            GartaNia.Fundamentals.Enums.Function.Document_Delete,
+            GartaNia.Fundamentals.Enums.Function.Document_DeleteCreated,
+            GartaNia.Fundamentals.Enums.Function.Document_UndoCheckOutOfAnotherUser,
+            GartaNia.Fundamentals.Enums.Function.Document_CheckOut,
+            GartaNia.Fundamentals.Enums.Function.Document_VersionOverwriteOwnMinor,
+            GartaNia.Fundamentals.Enums.Function.Document_VersionOverwriteOtherMinor,
+            GartaNia.Fundamentals.Enums.Function.Document_VersionOverwriteOwnMajor,
+            GartaNia.Fundamentals.Enums.Function.Document_VersionOverwriteOtherMajor,
+            GartaNia.Fundamentals.Enums.Function.Document_VersionRollBack,
+            GartaNia.Fundamentals.Enums.Function.Document_VersionDraft,
+            GartaNia.Fundamentals.Enums.Function.Document_VersionPublish,
+            GartaNia.Fundamentals.Enums.Function.Document_VersionUnpublish,
+            GartaNia.Fundamentals.Enums.Function.Document_ShowOthersUnpublishedDocuments,
+            GartaNia.Fundamentals.Enums.Function.Document_SaveDocument,
+            GartaNia.Fundamentals.Enums.Function.Template_Edit,
+            GartaNia.Fundamentals.Enums.Function.Template_Delete,
+            GartaNia.Fundamentals.Enums.Function.Template_Create,
+            GartaNia.Fundamentals.Enums.Function.Template_View,
+            GartaNia.Fundamentals.Enums.Function.Template_Move
         }
         End Function
 
@@ -650,7 +650,7 @@ Namespace Model.Providers.Database
             ObjectData.Allowed = dr.Allow
             ObjectData.CreatedBy_Name = String.Empty
 
-            Dim cUserInformation As Users.UserInformation
+            Dim cUserInformation As GartaNia.Fundamentals.Model.Users.UserInformation
             cUserInformation = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, ObjectData.CreatedBy_Name)
             If cUserInformation IsNot Nothing Then ObjectData.CreatedBy_DisplayName = cUserInformation.DisplayName
         End Sub
@@ -727,7 +727,7 @@ Namespace Model.Providers.Database
             ObjectData.RoleName = dr.RoleName
             ObjectData.CreatedBy_Name = String.Empty
 
-            Dim cUserInformation As Users.UserInformation
+            Dim cUserInformation As GartaNia.Fundamentals.Model.Users.UserInformation
             cUserInformation = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy, ObjectData.CreatedBy_Name)
             If cUserInformation IsNot Nothing Then ObjectData.CreatedBy_DisplayName = cUserInformation.DisplayName
         End Sub

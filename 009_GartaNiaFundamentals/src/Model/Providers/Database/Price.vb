@@ -25,13 +25,13 @@ Namespace Model.Providers.Database
         ''' Returns Nothing when Price_LoadPrices returns no row. Only the first row is used.
         ''' </summary>
         Public Overrides Function LoadPrices() As GartaNia.Fundamentals.Model.LicenseManager.Price
-            Dim result As LicenseManager.Price = Nothing
+            Dim result As GartaNia.Fundamentals.Model.LicenseManager.Price = Nothing
             'Load object data
             Dim dr As Price_LoadPrices = Nothing
             Try
                 dr = New Price.Price_LoadPrices(LoadPrices_DR())
                 If dr.Read Then
-                    result = New LicenseManager.Price(DatabaseProvider)
+                    result = New GartaNia.Fundamentals.Model.LicenseManager.Price(DatabaseProvider)
                     FillProperties(result, dr)
                 End If
             Finally
@@ -57,13 +57,13 @@ Namespace Model.Providers.Database
         ''' <summary>
         ''' The caller owns the returned reader and must close it to free the connection.
         ''' </summary>
-        Private Function LoadPrices_DR() As SqlClient.SqlDataReader
+        Private Function LoadPrices_DR() As Microsoft.Data.SqlClient.SqlDataReader
 
             ' declare database connection
-            Dim conn As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
+            Dim conn As New Microsoft.Data.SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
 
             ' create sql strored procedure command object
-            Dim sqlStmd As New SqlClient.SqlCommand("Price_LoadPrices", conn)
+            Dim sqlStmd As New Microsoft.Data.SqlClient.SqlCommand("Price_LoadPrices", conn)
 
             ' set command type 
             sqlStmd.CommandType = CommandType.StoredProcedure
@@ -81,10 +81,10 @@ Namespace Model.Providers.Database
         Public Overrides Function Save(price As GartaNia.Fundamentals.Model.LicenseManager.Price) As Integer
 
             ' declare database connection
-            Dim conn As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
+            Dim conn As New Microsoft.Data.SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
 
             ' create sql strored procedure command object
-            Dim sqlStmd As New SqlClient.SqlCommand("Price_Save", conn)
+            Dim sqlStmd As New Microsoft.Data.SqlClient.SqlCommand("Price_Save", conn)
 
             Try
                 ' create sql consstraint parameters for storing output id
@@ -134,7 +134,7 @@ Namespace Model.Providers.Database
             Private _PricePerMobileUser As Integer
             Private _PricePerGBDocument As Integer
 
-            Public Sub New(ByVal dataReader As SqlClient.SqlDataReader)
+            Public Sub New(ByVal dataReader As Microsoft.Data.SqlClient.SqlDataReader)
                 MyBase.New(dataReader)
             End Sub
 

@@ -652,7 +652,7 @@ Namespace Model.Providers.Database
             _CachedUserInformation = New GartaNiaDictionary(Of Integer, Model.Users.UserInformation)
             ' The cast requires the database implementation of UserInformation, because LoadAll is
             ' declared there. e.Provider is the provider the engine was created with.
-            Dim items As GartaNiaObjectList(Of Model.Users.UserInformation) = CType(e.Provider.UserInformation, Providers.Database.Users.UserInformation).LoadAll
+            Dim items As GartaNiaObjectList(Of Model.Users.UserInformation) = CType(e.Provider.UserInformation, GartaNia.Fundamentals.Model.Providers.Database.UserInformation).LoadAll
             For Each aUserInformation As Model.Users.UserInformation In items
                 If _CachedUserInformation.ContainsKey(aUserInformation.UserId) Then
                     _CachedUserInformation(aUserInformation.UserId) = aUserInformation
@@ -670,7 +670,7 @@ Namespace Model.Providers.Database
             ' After ClearCache the dictionary is recreated here, holding only users changed since
             ' the last pass until the next full load.
             If _CachedUserInformation Is Nothing Then _CachedUserInformation = New GartaNiaDictionary(Of Integer, Model.Users.UserInformation)
-            Dim items As GartaNiaObjectList(Of Model.Users.UserInformation) = CType(e.Provider.UserInformation, GartaNia.Fundamentals.Model.Providers.Database.Users.UserInformation).LoadChanged(e.LastLoadTime)
+            Dim items As GartaNiaObjectList(Of Model.Users.UserInformation) = CType(e.Provider.UserInformation, GartaNia.Fundamentals.Model.Providers.Database.UserInformation).LoadChanged(e.LastLoadTime)
             For Each aUserInformation As Model.Users.UserInformation In items
                 If _CachedUserInformation.ContainsKey(aUserInformation.UserId) Then
                     _CachedUserInformation(aUserInformation.UserId) = aUserInformation
@@ -1146,7 +1146,7 @@ Namespace Model.Providers.Database
         Public Overrides ReadOnly Property User() As Providers.Users.User
             Get
                 If _User Is Nothing Then
-                    _User = New Users.User(Me)
+                    _User = New GartaNia.Fundamentals.Model.Users.User(Me)
                 End If
                 Return _User
             End Get
@@ -1157,7 +1157,7 @@ Namespace Model.Providers.Database
         Public Overrides ReadOnly Property Group() As Providers.Users.Group
             Get
                 If _Group Is Nothing Then
-                    _Group = New Users.Group(Me)
+                    _Group = New GartaNia.Fundamentals.Model.Users.Group(Me)
                 End If
                 Return _Group
             End Get
@@ -4202,7 +4202,14 @@ Namespace Model.Providers.Database
             ''' and field initializers run. Ordinal fields set here must not have initializers, or
             ''' they are overwritten afterwards.
             ''' </summary>
-            Protected MustOverride Sub GetOrdinal()
+            Protected MustOverride Overloads Sub GetOrdinal()
+
+            ''' <summary>
+            ''' The ordinal of the named column of the wrapper's reader.
+            ''' </summary>
+            Protected Overloads Function GetOrdinal(ByVal columnName As String) As Integer
+                Return GartaNiaDB.SQLDataReader.GetOrdinal(columnName)
+            End Function
 
             Public Function Read() As Boolean
                 Return GartaNiaDB.SQLDataReader.Read()

@@ -50,14 +50,14 @@ Namespace Model.Providers.Database
             Return CheckName
         End Function
         Public Overrides Function LoadByType(typeId As Integer, tableId As Enums.TableId, checkPermissions As Boolean) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report)
-            Dim returnList As New GartaNiaObjectList(Of LicenseManager.Reporting.Report)
+            Dim returnList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report)
             Dim dr As Report.ReportLoadByType = Nothing
             ' The Finally closes the reader, and through CloseConnection its connection, even if
             ' FillProperties throws partway through the loop.
             Try
                 dr = New Report.ReportLoadByType(ReportLoadByType_DR(typeId, tableId, checkPermissions))
                 While dr.Read
-                    Dim report As New LicenseManager.Reporting.Report(DatabaseProvider)
+                    Dim report As New GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report(DatabaseProvider)
                     FillProperties(report, dr)
                     returnList.Add(report)
                 End While
@@ -72,7 +72,7 @@ Namespace Model.Providers.Database
         Public Overrides Function LoadDefinitionsByTableId(tableId As Enums.TableId) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report)
             ' The filter runs in memory after LoadAll has read every report, including the full
             ' definition text.
-            Dim objectList = New GartaNiaObjectList(Of LicenseManager.Reporting.Report)(From x In LoadAll() Where x.TableId = tableId)
+            Dim objectList = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report)(From x In LoadAll() Where x.TableId = tableId)
             For Each report In objectList
                 ' Clearing the text leaves only metadata. Save reloads the stored definition when
                 ' Report is empty and ReportByteArray is Nothing, so an object from here can be
@@ -83,12 +83,12 @@ Namespace Model.Providers.Database
             LoadDefinitionsByTableId = objectList
         End Function
         Public Overrides Function LoadAll() As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report)
-            Dim returnList As New GartaNiaObjectList(Of LicenseManager.Reporting.Report)
+            Dim returnList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report)
             Dim dr As Report.ReportLoadAll = Nothing
             Try
                 dr = New Report.ReportLoadAll(ReportLoadAll_DR)
                 While dr.Read
-                    Dim report As New LicenseManager.Reporting.Report(DatabaseProvider)
+                    Dim report As New GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report(DatabaseProvider)
                     FillProperties(report, dr)
                     returnList.Add(report)
                 End While
@@ -126,7 +126,7 @@ Namespace Model.Providers.Database
             ObjectData.GenerateAtStartup = dr.GenerateAtStartup
             ' This is the text that Save writes through PackParameterDefaultValues, unpacked back
             ' into values.
-            ObjectData.ParameterDefaultValues = LicenseManager.Reporting.Report.UnPackParameterDefaultValues(dr.ParameterDefaultValues)
+            ObjectData.ParameterDefaultValues = GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report.UnPackParameterDefaultValues(dr.ParameterDefaultValues)
             ObjectData.ShowMode = dr.ShowMode
 
         End Sub
@@ -160,7 +160,7 @@ Namespace Model.Providers.Database
             ObjectData.Report = dr.Report
 
             ObjectData.GenerateAtStartup = dr.GenerateAtStartup
-            ObjectData.ParameterDefaultValues = LicenseManager.Reporting.Report.UnPackParameterDefaultValues(dr.ParameterDefaultValues)
+            ObjectData.ParameterDefaultValues = GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report.UnPackParameterDefaultValues(dr.ParameterDefaultValues)
             ObjectData.ShowMode = dr.ShowMode
 
         End Sub
@@ -183,14 +183,14 @@ Namespace Model.Providers.Database
 
         Public Overrides Function LoadById(reportId As Integer) As GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report
 
-            Dim Report As LicenseManager.Reporting.Report = Nothing
+            Dim Report As GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report = Nothing
 
             Dim dr As Report.ReportLoadById = Nothing
             Try
                 dr = New Report.ReportLoadById(ReportLoadById_DR(reportId))
                 ' If no row matches, Nothing is returned. Only the first row is used.
                 If dr.Read Then
-                    Report = New LicenseManager.Reporting.Report(DatabaseProvider)
+                    Report = New GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report(DatabaseProvider)
                     FillProperties(Report, dr)
                 End If
             Finally
@@ -223,7 +223,7 @@ Namespace Model.Providers.Database
                 .CustomerIds = dr.CustomerIds
 
                 .GenerateAtStartup = dr.GenerateAtStartup
-                .ParameterDefaultValues = LicenseManager.Reporting.Report.UnPackParameterDefaultValues(dr.ParameterDefaultValues)
+                .ParameterDefaultValues = GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report.UnPackParameterDefaultValues(dr.ParameterDefaultValues)
                 .ShowMode = dr.ShowMode
 
                 ' ReportByteArray has to be assigned before the check below, because
@@ -231,7 +231,7 @@ Namespace Model.Providers.Database
                 ' form is kept. Either the byte array stays and Report is cleared to an empty
                 ' string, or the Report text stays and ReportByteArray is set to Nothing.
                 .ReportByteArray = dr.ReportByteArray
-                If LicenseManager.Reporting.Report.ReportWasNotSavedAsByteAray(ObjectData) Then
+                If GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report.ReportWasNotSavedAsByteAray(ObjectData) Then
                     .ReportByteArray = Nothing
                 Else
                     .Report = String.Empty
@@ -268,7 +268,7 @@ Namespace Model.Providers.Database
                     ' LoadDefinitionsByTableId, gets its definition back from the stored row.
                     ' LoadById keeps only one of the two forms, so at most one of the two copies
                     ' below takes effect.
-                    Dim dbReport As LicenseManager.Reporting.Report = LoadById(report.ReportId)
+                    Dim dbReport As GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report = LoadById(report.ReportId)
                     ' If no row is stored for this ReportId, there is no definition to merge.
                     ' Nothing is written and 0 is returned.
                     If dbReport Is Nothing Then Return 0
@@ -434,12 +434,12 @@ Namespace Model.Providers.Database
         End Function
 
         Public Overrides Function LoadReportHeaders(installationId As Integer, version As String) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report)
-            Dim returnList As New GartaNiaObjectList(Of LicenseManager.Reporting.Report)
+            Dim returnList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report)
             Dim dr As Report.ReportLoadReportHeaders = Nothing
             Try
                 dr = New Report.ReportLoadReportHeaders(ReportLoadReportHeaders_DR(installationId, version))
                 While dr.Read
-                    Dim report As New LicenseManager.Reporting.Report(DatabaseProvider)
+                    Dim report As New GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report(DatabaseProvider)
                     FillProperties(report, dr)
                     returnList.Add(report)
                 End While
@@ -466,12 +466,12 @@ Namespace Model.Providers.Database
         End Function
 
         Public Overrides Function LoadReportHeaders(customerName As String, encryptedDatabaseNameHash As Byte(), version As String) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report)
-            Dim returnList As New GartaNiaObjectList(Of LicenseManager.Reporting.Report)
+            Dim returnList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report)
             Dim dr As Report.ReportLoadReportHeaders = Nothing
             Try
                 dr = New Report.ReportLoadReportHeaders(ReportLoadReportHeaders_DR(customerName, encryptedDatabaseNameHash, version))
                 While dr.Read
-                    Dim report As New LicenseManager.Reporting.Report(DatabaseProvider)
+                    Dim report As New GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report(DatabaseProvider)
                     FillProperties(report, dr)
                     returnList.Add(report)
                 End While
@@ -523,7 +523,7 @@ Namespace Model.Providers.Database
 
         Public Overrides Function LoadReportDefinitionByCustomer(reportId As Integer, customerName As String, encryptedDatabaseNameHash As Byte(), version As String) As GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report
 
-            Dim report As LicenseManager.Reporting.Report = Nothing
+            Dim report As GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report = Nothing
             Dim dr As Report.LoadDefinitionByCustomer = Nothing
 
             Try
@@ -532,8 +532,8 @@ Namespace Model.Providers.Database
                 ' property keeps what the new Report holds. If no row matches, Nothing is
                 ' returned.
                 If dr.Read Then
-                    report = New LicenseManager.Reporting.Report(DatabaseProvider)
-                    If LicenseManager.Reporting.Report.ReportWasNotSavedAsByteAray(dr.ReportByteArray) Then
+                    report = New GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report(DatabaseProvider)
+                    If GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report.ReportWasNotSavedAsByteAray(dr.ReportByteArray) Then
                         report.Report = dr.Report
                     Else
                         report.ReportByteArray = dr.ReportByteArray
@@ -565,7 +565,7 @@ Namespace Model.Providers.Database
         End Function
 
         Public Overrides Function LoadReportDefinitionByInstallationId(reportId As Integer, installationId As Integer, version As String) As GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report
-            Dim report As LicenseManager.Reporting.Report = Nothing
+            Dim report As GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report = Nothing
             Dim dr As Report.LoadDefinitionByInstallationId = Nothing
 
             Try
@@ -573,8 +573,8 @@ Namespace Model.Providers.Database
                 ' As in LoadReportDefinitionByCustomer, only the definition is set, in one form.
                 ' If no row matches, Nothing is returned.
                 If dr.Read Then
-                    report = New LicenseManager.Reporting.Report(DatabaseProvider)
-                    If LicenseManager.Reporting.Report.ReportWasNotSavedAsByteAray(dr.ReportByteArray) Then
+                    report = New GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report(DatabaseProvider)
+                    If GartaNia.Fundamentals.Model.LicenseManager.Reporting.Report.ReportWasNotSavedAsByteAray(dr.ReportByteArray) Then
                         report.Report = dr.Report
                     Else
                         report.ReportByteArray = dr.ReportByteArray

@@ -27,7 +27,7 @@ Namespace Model.Providers.Database
                     ''' empty, never Nothing.
                     ''' </summary>
                     Public Overrides Function LoadByReportId(reportId As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.Reporting.ReportCustomer)
-                        Dim returnObjectList As New GartaNiaObjectList(Of LicenseManager.Reporting.ReportCustomer)
+                        Dim returnObjectList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.Reporting.ReportCustomer)
                         Dim dr As ReportCustomerLoadByReportId
 
                         Try
@@ -36,7 +36,7 @@ Namespace Model.Providers.Database
                             dr = New ReportCustomerLoadByReportId(ReportCustomerLoadByReportId_DR())
 
                             While dr.Read
-                                Dim objectData As New LicenseManager.Reporting.ReportCustomer(DatabaseProvider)
+                                Dim objectData As New GartaNia.Fundamentals.Model.LicenseManager.Reporting.ReportCustomer(DatabaseProvider)
                                 FillProperties(objectData, dr)
                                 returnObjectList.Add(objectData)
                             End While

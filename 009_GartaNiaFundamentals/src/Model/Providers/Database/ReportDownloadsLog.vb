@@ -25,7 +25,7 @@ Namespace Model.Providers.Database
     ''' procedure decides which rows come back. An empty page gives an empty list.
     ''' </summary>
     Public Overrides Function LoadReportDownloadsLog(reportId As Integer, customerId As Integer, itemsPerPage As Integer, pageIndex As Integer, referenceRecordId As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.Reporting.ReportDownloadsLog)
-      Dim returnObjectList As New GartaNiaObjectList(Of LicenseManager.Reporting.ReportDownloadsLog)
+      Dim returnObjectList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.Reporting.ReportDownloadsLog)
       Dim dr As ReportDownloadLog_LoadLog
 
       Try
@@ -34,7 +34,7 @@ Namespace Model.Providers.Database
         dr = New ReportDownloadLog_LoadLog(LoadReportDownloadsLog_DR(reportId, customerId, itemsPerPage, pageIndex, referenceRecordId))
 
         While dr.Read
-          Dim objectData As New LicenseManager.Reporting.ReportDownloadsLog(DatabaseProvider)
+          Dim objectData As New GartaNia.Fundamentals.Model.LicenseManager.Reporting.ReportDownloadsLog(DatabaseProvider)
           FillProperties(objectData, dr)
           If objectData IsNot Nothing Then
             returnObjectList.Add(objectData)

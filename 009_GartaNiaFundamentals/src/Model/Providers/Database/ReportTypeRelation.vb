@@ -31,14 +31,14 @@ Namespace Model.Providers.Database
     ''' the list is empty.
     ''' </summary>
     Public Overrides Function LoadByReportId(reportId As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.Reporting.ReportTypeRelation)
-      Dim returnObjectList As New GartaNiaObjectList(Of LicenseManager.Reporting.ReportTypeRelation)
+      Dim returnObjectList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.Reporting.ReportTypeRelation)
       Dim dr As LoadByReportIdDR
 
       Try
         dr = New LoadByReportIdDR(LoadByReportId_DR(reportId))
 
         While dr.Read
-          Dim objectData As New LicenseManager.Reporting.ReportTypeRelation(DatabaseProvider)
+          Dim objectData As New GartaNia.Fundamentals.Model.LicenseManager.Reporting.ReportTypeRelation(DatabaseProvider)
           FillProperties(objectData, dr)
           returnObjectList.Add(objectData)
         End While

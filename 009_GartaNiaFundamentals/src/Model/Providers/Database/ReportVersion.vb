@@ -26,7 +26,7 @@ Namespace Model.Providers.Database
                     ''' rows.
                     ''' </summary>
                     Public Overrides Function LoadByReportId(reportId As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.Reporting.ReportVersion)
-                        Dim returnObjectList As New GartaNiaObjectList(Of LicenseManager.Reporting.ReportVersion)
+                        Dim returnObjectList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.Reporting.ReportVersion)
                         Dim dr As ReportVersionLoadByReportId
 
                         Try
@@ -35,7 +35,7 @@ Namespace Model.Providers.Database
                             dr = New ReportVersionLoadByReportId(ReportVersionLoadByReportId_DR())
 
                             While dr.Read
-                                Dim objectData As New LicenseManager.Reporting.ReportVersion(DatabaseProvider)
+                                Dim objectData As New GartaNia.Fundamentals.Model.LicenseManager.Reporting.ReportVersion(DatabaseProvider)
                                 FillProperties(objectData, dr)
                                 returnObjectList.Add(objectData)
                             End While

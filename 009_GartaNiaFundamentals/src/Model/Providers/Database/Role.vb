@@ -674,7 +674,7 @@ Namespace Model.Providers.Database
                     Catch ex As Exception
                         ' The failure is logged with the row's exception text, and the loop
                         ' continues with the next row.
-                        Log.LogException.ThrowDebugExceptionFromClient(DatabaseProvider, "DEV say (70957): DebugException in LoadFunctionsInRole" & vbNewLine & ex.ToString, True)
+                        Global.GartaNia.Fundamentals.Model.Log.LogException.ThrowDebugExceptionFromClient(DatabaseProvider, "DEV say (70957): DebugException in LoadFunctionsInRole" & vbNewLine & ex.ToString, True)
                     End Try
                 End While
             Finally
@@ -867,7 +867,7 @@ Namespace Model.Providers.Database
             Try
                 dr = New Role_LoadRolesForItem(Role_LoadRolesForItem_DR(searchQuery))
                 While dr.Read()
-                    Dim objectData As RoleForItemSearchEntry = New RoleForItemSearchEntry(DatabaseProvider)
+                    Dim objectData As GartaNia.Fundamentals.Model.Permission.RoleForItemSearchEntry = New GartaNia.Fundamentals.Model.Permission.RoleForItemSearchEntry(DatabaseProvider)
                     FillProperties(objectData, dr)
                     res.Add(objectData)
                 End While

@@ -61,7 +61,7 @@ Namespace Model.Providers.Database
                 cn.Open()
                 cm.ExecuteNonQuery()
             Catch ex As Exception
-                LogException.LogFromServer(DatabaseProvider, ex.ToString, True)
+                GartaNia.Fundamentals.Model.Log.LogException.LogFromServer(DatabaseProvider, ex.ToString, True)
             Finally
                 ' Runs on both success and failure, so the connection is closed even when the
                 ' exception was only logged.
@@ -82,7 +82,7 @@ Namespace Model.Providers.Database
                 cn.Open()
                 cm.ExecuteNonQuery()
             Catch ex As Exception
-                LogException.LogFromServer(DatabaseProvider, ex.ToString, True)
+                GartaNia.Fundamentals.Model.Log.LogException.LogFromServer(DatabaseProvider, ex.ToString, True)
             Finally
                 cn.Close()
             End Try

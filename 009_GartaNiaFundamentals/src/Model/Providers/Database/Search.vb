@@ -365,7 +365,7 @@ Namespace Model.Providers.Database
                 .LastUsed = Date.Now()
 
 
-                .Type = CType(dr.Type, DocumentType)
+                .Type = CType(dr.Type, Enums.DocumentType)
                 .TemplateId = dr.TemplateId
                 .Summary = dr.summary
                 .Number = dr.Number
@@ -701,7 +701,7 @@ Namespace Model.Providers.Database
             ' The description also goes through FixSearchTitle, so it must not be Nothing either.
             FixSearchTitle(searchDescription)
 
-            Dim noiseList As GartaNiaObjectList(Of DtSearchNoiseList) = DtSearchNoiseList.LoadAll(provider)
+            Dim noiseList As GartaNiaObjectList(Of DtSearchNoiseList) = GartaNia.Fundamentals.Model.dtSearch.DtSearchNoiseList.LoadAll(provider)
 
             ' Only noise entries for the tables being searched are handed to the filter.
             ' FILE_FOLDER entries are kept when either file folders or OU folders are searched,
@@ -801,10 +801,10 @@ Namespace Model.Providers.Database
 
             ' Replacement rules run on the finished text and filter parts, after the AND joins are
             ' in place, so the rules also see "AND" and the field prefixes added above.
-            Dim replacementRuleList = ReplacementRule.LoadAll(provider)
+            Dim replacementRuleList = GartaNia.Fundamentals.Model.DtSearch.ReplacementRule.LoadAll(provider)
             If replacementRuleList IsNot Nothing Then
-                queryText = ReplacementRule.GetStringValueWithReplacementOptions(queryText, replacementRuleList)
-                filterString = ReplacementRule.GetStringValueWithReplacementOptions(filterString, replacementRuleList)
+                queryText = Global.GartaNia.Fundamentals.Model.DtSearch.ReplacementRule.GetStringValueWithReplacementOptions(queryText, replacementRuleList)
+                filterString = Global.GartaNia.Fundamentals.Model.DtSearch.ReplacementRule.GetStringValueWithReplacementOptions(filterString, replacementRuleList)
             End If
 
             Dim query As String = queryText & " " & connectWord & filterString
@@ -1341,7 +1341,7 @@ Namespace Model.Providers.Database
 
         ''' <summary>
         ''' Folds the group ids into ranges of consecutive numbers so the query stays short. Every
-        ''' id must be a numeric string, since Convert.ToInt32 throws otherwise; duplicates are
+        ''' id must be a numeric string, since System.Convert.ToInt32 throws otherwise; duplicates are
         ''' removed before folding.
         ''' </summary>
         Private Shared Function GetPermissionGroupQuery(ByVal groupIdList As List(Of String)) As String

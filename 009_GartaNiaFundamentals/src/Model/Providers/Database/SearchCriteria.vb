@@ -229,11 +229,11 @@ Namespace Model.Providers.Database
                 ' Only search preferences are converted here, whatever the row's type.
                 ' AddressBookSearchPreference is never set by this overload.
                 .SearchPreference = ConvertStringToSearchUserPreferences(dr.SearchPreference, Name)
-                Dim userInfo = UserInformation.LoadById(Provider, dr.CreatedBy)
+                Dim userInfo = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy)
                 .CreatedBy_DisplayName = userInfo.DisplayName
                 .LastEditedBy = dr.LastEditedBy
                 .LastEdited = dr.LastEdited
-                Dim LastEditedInfo = UserInformation.LoadById(Provider, dr.LastEditedBy)
+                Dim LastEditedInfo = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy)
                 ' A last editor who cannot be loaded leaves LastEditedBy_DisplayName unassigned
                 ' instead of failing the load.
                 If LastEditedInfo IsNot Nothing Then .LastEditedBy_DisplayName = LastEditedInfo.DisplayName
@@ -309,7 +309,7 @@ Namespace Model.Providers.Database
                 ' the conversion. The caller gets Nothing either way.
                 Try
                     log = String.Format("96933_02 - ConvertStringToSearchUserPreferences: criteriaName: {0} ", criteriaName) + vbCrLf + ex.ToString
-                    LogException.MultipleLog(Provider, log, ExceptionType.Server, True, 5)
+                    Global.GartaNia.Fundamentals.Model.Log.LogException.MultipleLog(Provider, log, ExceptionType.Server, True, 5)
                 Catch ex2 As Exception
                 End Try
                 Return Nothing
@@ -524,12 +524,12 @@ Namespace Model.Providers.Database
                 Else
                     .AddressBookSearchPreference = ConvertStringToABSearchUserPreferences(dr.SearchPreference)
                 End If
-                Dim userData = UserInformation.LoadById(Provider, dr.CreatedBy)
+                Dim userData = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy)
                 ' A creator who cannot be loaded gives an empty display name.
                 If userData IsNot Nothing Then .CreatedBy_DisplayName = userData.DisplayName Else .CreatedBy_DisplayName = ""
                 .LastEditedBy = dr.LastEditedBy
                 .LastEdited = dr.LastEdited
-                Dim LastEditedInfo = UserInformation.LoadById(Provider, dr.LastEditedBy)
+                Dim LastEditedInfo = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy)
                 If LastEditedInfo IsNot Nothing Then .LastEditedBy_DisplayName = LastEditedInfo.DisplayName
                 .SearchCriteriaType = dr.SearchCriteriaType
                 .DefaultSearchTemplate = dr.DefaultSearchTemplate
@@ -561,12 +561,12 @@ Namespace Model.Providers.Database
                     .AddressBookSearchPreference = ConvertStringToABSearchUserPreferences(dr.SearchPreference)
                 End If
 
-                Dim userData = UserInformation.LoadById(Provider, dr.CreatedBy)
+                Dim userData = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.CreatedBy)
                 ' A creator who cannot be loaded gives an empty display name.
                 .CreatedBy_DisplayName = If(userData IsNot Nothing, userData.DisplayName, "")
                 .LastEditedBy = dr.LastEditedBy
                 .LastEdited = dr.LastEdited
-                Dim LastEditedInfo = UserInformation.LoadById(Provider, dr.LastEditedBy)
+                Dim LastEditedInfo = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.LastEditedBy)
                 If LastEditedInfo IsNot Nothing Then .LastEditedBy_DisplayName = LastEditedInfo.DisplayName
                 .DefaultSearchTemplate = dr.DefaultSearchTemplate
                 .SearchTemplateIconId = dr.SearchTemplateIconId

@@ -69,7 +69,7 @@ Namespace Model.Providers.Database
         Public Overrides Function GetValueStringsNew() As GartaNiaObjectList(Of Model.Setting.Value)
             Dim result As New GartaNiaObjectList(Of Model.Setting.Value)
             Dim CorrectedValues As List(Of Model.Setting.Value)
-            Dim license As License.License = Nothing
+            Dim license As GartaNia.Fundamentals.Model.License.License = Nothing
             Dim serverInfo As SQLServerSystemInfo
 
             Dim userPrefs As ApplicationUserPreferences = ApplicationUserPreferences.LoadByUserIdNew(DatabaseProvider, DatabaseProvider.UserId)
@@ -368,7 +368,7 @@ Namespace Model.Providers.Database
             End Try
         End Function
         Private Sub ThrowDebugException(msg As String, isTryCatched As Boolean)
-            Log.LogException.ThrowDebugExceptionFromClient(Me.Provider, msg, isTryCatched)
+            Global.GartaNia.Fundamentals.Model.Log.LogException.ThrowDebugExceptionFromClient(Me.Provider, msg, isTryCatched)
         End Sub
         Private Sub ThrowDebugException(msg As String)
             If String.IsNullOrEmpty(msg) Then Return
@@ -380,7 +380,7 @@ Namespace Model.Providers.Database
             If dr.Value.StartsWith("<?xml version=") Then
                 Return Nothing
             End If
-            Dim license As License.License = Nothing
+            Dim license As GartaNia.Fundamentals.Model.License.License = Nothing
 
             Try
                 Dim licenseXmlString As String = GartaNia.Fundamentals.Model.LicenseManager.Installation.DecryptData(dr.Value)

@@ -99,7 +99,7 @@ Namespace Model.Providers.Database
 
         End Class
         Public Overrides Function LoadBySubscriptionId(subscriptionId As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Subscription.SubscriptionUser)
-            Dim ResultList As New GartaNiaObjectList(Of Subscription.SubscriptionUser)
+            Dim ResultList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Subscription.SubscriptionUser)
             Dim dr As SubscriptionLoadBySubscriptionId
 
             Try
@@ -107,7 +107,7 @@ Namespace Model.Providers.Database
                 ' Each row becomes one SubscriptionUser. A subscription with no followers returns
                 ' an empty list, not Nothing.
                 While dr.Read
-                    Dim SubscriptionUser As New Subscription.SubscriptionUser(DatabaseProvider)
+                    Dim SubscriptionUser As New GartaNia.Fundamentals.Model.Subscription.SubscriptionUser(DatabaseProvider)
                     FillProperties(SubscriptionUser, dr)
                     ResultList.Add(SubscriptionUser)
                 End While

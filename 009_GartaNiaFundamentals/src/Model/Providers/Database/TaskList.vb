@@ -25,13 +25,13 @@ Namespace Model.Providers.Database
         ''' because this procedure's wrapper does not read that column.
         ''' </summary>
         Public Overrides Function LoadById(ByVal taskListId As Integer) As GartaNia.Fundamentals.Model.Notification.TaskList
-            Dim TaskList As Notification.TaskList
+            Dim TaskList As GartaNia.Fundamentals.Model.Notification.TaskList
             Dim dr As TaskListLoadById
 
             Try
                 dr = New TaskListLoadById(TaskListLoadById_DR(taskListId))
                 If dr.Read Then
-                    TaskList = New Notification.TaskList(DatabaseProvider)
+                    TaskList = New GartaNia.Fundamentals.Model.Notification.TaskList(DatabaseProvider)
                     FillProperties(TaskList, dr)
                 End If
             Finally
@@ -60,13 +60,13 @@ Namespace Model.Providers.Database
         End Sub
 
         Public Overrides Function LoadAll() As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Notification.TaskList)
-            Dim ObjectList As New GartaNiaObjectList(Of Notification.TaskList)
+            Dim ObjectList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Notification.TaskList)
             Dim dr As TaskListLoadAll
             Try
                 ' If this throws, dr stays Nothing and the Finally block skips Close.
                 dr = New TaskListLoadAll(TaskListLoadAll_DR)
                 While dr.Read
-                    Dim TaskList As New Notification.TaskList(DatabaseProvider)
+                    Dim TaskList As New GartaNia.Fundamentals.Model.Notification.TaskList(DatabaseProvider)
                     FillProperties(TaskList, dr)
                     ObjectList.Add(TaskList)
                 End While

@@ -32,11 +32,11 @@ Namespace Model.Providers.Database
 		Public Overrides Function LoadById(TaskTypeId As Integer) As GartaNia.Fundamentals.Model.Notification.TaskType
 
 			Dim dr As TaskTypeLoadById
-			Dim obj As Notification.TaskType
+			Dim obj As GartaNia.Fundamentals.Model.Notification.TaskType
 			Try
 				dr = New TaskTypeLoadById(TaskTypeLoadById_DR(TaskTypeId))
 				If dr.Read() Then
-					obj = New Notification.TaskType(DatabaseProvider)
+					obj = New GartaNia.Fundamentals.Model.Notification.TaskType(DatabaseProvider)
 					FillProperties(obj, dr)
 				Else
 					Return Nothing
@@ -70,12 +70,12 @@ Namespace Model.Providers.Database
 		''' </summary>
 		Public Overrides Function LoadAll() As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Notification.TaskType)
 
-			Dim ol As New GartaNiaObjectList(Of Notification.TaskType)()
+			Dim ol As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Notification.TaskType)()
 			Dim dr As TaskTypeLoadAll
 			Try
 				dr = New TaskTypeLoadAll(TaskTypeLoadAll_DR())
 				While dr.Read()
-					Dim obj As New Notification.TaskType(DatabaseProvider)
+					Dim obj As New GartaNia.Fundamentals.Model.Notification.TaskType(DatabaseProvider)
 					FillProperties(obj, dr)
 					ol.Add(obj)
 				End While

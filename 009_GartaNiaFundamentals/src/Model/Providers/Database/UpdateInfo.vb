@@ -24,13 +24,13 @@ Namespace Model.Providers.Database
 		''' row is used if several come back.
 		''' </summary>
 		Public Overrides Function LoadByVersion(ByVal version As String, ByVal customerName As String) As GartaNia.Fundamentals.Model.LicenseManager.UpdateInfo
-			Dim res As LicenseManager.UpdateInfo = Nothing
+			Dim res As GartaNia.Fundamentals.Model.LicenseManager.UpdateInfo = Nothing
 			Dim objdr As UpdateInfoLoadByVersion = Nothing
 
 			Try
 				objdr = New UpdateInfoLoadByVersion(UpdateInfoLoadByVersion_DR(version, customerName))
 				If objdr.Read() Then
-					res = New LicenseManager.UpdateInfo(DatabaseProvider)
+					res = New GartaNia.Fundamentals.Model.LicenseManager.UpdateInfo(DatabaseProvider)
 					res.Path = objdr.Path
 					res.Login = objdr.Login
 					res.Password = objdr.Password

@@ -72,13 +72,13 @@ Namespace Model.Providers.Database
     ''' Returns every slot the procedure yields. An empty result gives an empty list, never Nothing.
     ''' </summary>
     Public Overloads Overrides Function LoadAll() As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.UpgradeTimeSlot)
-      Dim mCol As New GartaNiaObjectList(Of LicenseManager.UpgradeTimeSlot)
+      Dim mCol As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.UpgradeTimeSlot)
 
       Dim dr As UpgradeTimeSlotLoadAll = Nothing
       Try
         dr = New UpgradeTimeSlotLoadAll(UpgradeTimeSlotLoadAll_DR)
         Do Until dr.Read = False
-          Dim Obj As New LicenseManager.UpgradeTimeSlot(DatabaseProvider)
+          Dim Obj As New GartaNia.Fundamentals.Model.LicenseManager.UpgradeTimeSlot(DatabaseProvider)
           FillProperties(Obj, dr)
           mCol.Add(Obj)
         Loop
@@ -130,13 +130,13 @@ Namespace Model.Providers.Database
     ''' available.
     ''' </summary>
     Public Overloads Overrides Function LoadAvailableTimeSlots(ByVal daysSinceNow As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.UpgradeTimeSlot)
-      Dim mCol As New GartaNiaObjectList(Of LicenseManager.UpgradeTimeSlot)
+      Dim mCol As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.UpgradeTimeSlot)
 
       Dim dr As UpgradeTimeSlotLoadAvailableTimeSlots = Nothing
       Try
         dr = New UpgradeTimeSlotLoadAvailableTimeSlots(UpgradeTimeSlotLoadAvailableTimeSlots_DR(daysSinceNow))
         Do Until dr.Read = False
-          Dim Obj As New LicenseManager.UpgradeTimeSlot(DatabaseProvider)
+          Dim Obj As New GartaNia.Fundamentals.Model.LicenseManager.UpgradeTimeSlot(DatabaseProvider)
           FillProperties(Obj, dr)
           mCol.Add(Obj)
         Loop
@@ -215,13 +215,13 @@ Namespace Model.Providers.Database
     ''' UpgradeTimeSlot_LoadObsolete unchanged.
     ''' </summary>
     Public Overloads Overrides Function LoadObsoleteAppoinments(ByVal daysOffset As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.UpgradeTimeSlot)
-      Dim mCol As New GartaNiaObjectList(Of LicenseManager.UpgradeTimeSlot)
+      Dim mCol As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.UpgradeTimeSlot)
 
       Dim dr As UpgradeTimeSlotLoadObsoleteAppoinments = Nothing
       Try
         dr = New UpgradeTimeSlotLoadObsoleteAppoinments(UpgradeTimeSlotLoadObsoleteAppoinments_DR(daysOffset))
         Do Until dr.Read = False
-          Dim Obj As New LicenseManager.UpgradeTimeSlot(DatabaseProvider)
+          Dim Obj As New GartaNia.Fundamentals.Model.LicenseManager.UpgradeTimeSlot(DatabaseProvider)
           FillProperties(Obj, dr)
           mCol.Add(Obj)
         Loop

@@ -81,7 +81,7 @@ Namespace Model.Providers.Database
                         Case NodeType.OUFolder
                             history = OUFolder.Create(DatabaseProvider)
                         Case NodeType.File
-                            history = File.Create(DatabaseProvider)
+                            history = System.IO.File.Create(DatabaseProvider)
                             ' File-specific flags are filled only for file rows; the other kinds
                             ' never set them here.
                             CType(history, File).Locked = dataReader.Locked
@@ -90,11 +90,11 @@ Namespace Model.Providers.Database
                             CType(history, File).Status = dataReader.FileStatus
                         Case NodeType.FileFolder
                             history = GartaNia.Fundamentals.Model.Nodes.FileFolder.Create(DatabaseProvider)
-                            CType(history, Nodes.FileFolder).FileId = dataReader.FileId
-                            CType(history, Nodes.FileFolder).FolderType = dataReader.IsImageFolder
+                            CType(history, GartaNia.Fundamentals.Model.Nodes.FileFolder).FileId = dataReader.FileId
+                            CType(history, GartaNia.Fundamentals.Model.Nodes.FileFolder).FolderType = dataReader.IsImageFolder
                             ' A file folder counts as having children if it holds either documents
                             ' or document shortcuts.
-                            CType(history, Nodes.FileFolder).HasChildDocuments = dataReader.HasChildDocuments OrElse dataReader.HasChildDocumentShortCuts
+                            CType(history, GartaNia.Fundamentals.Model.Nodes.FileFolder).HasChildDocuments = dataReader.HasChildDocuments OrElse dataReader.HasChildDocumentShortCuts
                     End Select
 
                     ' Common fields are set after the type-specific branch, so every kind gets the
@@ -251,7 +251,7 @@ Namespace Model.Providers.Database
                                 ' read in document order, so a "value" or "valueUser" that comes
                                 ' before "setting" is converted without the type-specific default
                                 ' and list checks.
-                                Dim settingType As Setting.SettingEnum = 0
+                                Dim settingType As GartaNia.Fundamentals.Model.Setting.SettingEnum = 0
                                 For Each attribute As Xml.XmlAttribute In settingElement.Attributes
                                     If attribute IsNot Nothing Then
                                         Select Case attribute.Name
@@ -274,7 +274,7 @@ Namespace Model.Providers.Database
                                                             End If
                                                         End If
                                                     Else
-                                                        valueNew = CType(value, Setting.SettingDropDownItemNew)
+                                                        valueNew = CType(value, GartaNia.Fundamentals.Model.Setting.SettingDropDownItemNew)
                                                     End If
                                                     ' A concrete value that the setting's list does not
                                                     ' offer falls back to the default for that type.
@@ -283,7 +283,7 @@ Namespace Model.Providers.Database
                                                     If settingType <> 0 Then
                                                         If valueNew <> GartaNia.Fundamentals.Model.Setting.SettingDropDownItemNew.UseSystemSetting Then
                                                             If valueNew <> GartaNia.Fundamentals.Model.Setting.SettingDropDownItemNew.NotDefined Then
-                                                                Dim listItemList As List(Of Setting.SettingDropDownItemNew) = GartaNia.Fundamentals.Model.Setting.DropDownValueNew.GetDropDownListItems(settingType)
+                                                                Dim listItemList As List(Of GartaNia.Fundamentals.Model.Setting.SettingDropDownItemNew) = GartaNia.Fundamentals.Model.Setting.DropDownValueNew.GetDropDownListItems(settingType)
                                                                 If Not listItemList Is Nothing Then
                                                                     If listItemList.Contains(valueNew) = False Then
                                                                         valueNew = GartaNia.Fundamentals.Model.Setting.DropDownValueNew.GetDefaultItemForDropDownListItem(DatabaseProvider, settingType)
@@ -300,7 +300,7 @@ Namespace Model.Providers.Database
                                                 ' Converting the string to the enum fails on
                                                 ' non-numeric text, which lands in the catch and
                                                 ' aborts the whole conversion.
-                                                settingType = CType(attribute.Value, Setting.SettingEnum)
+                                                settingType = CType(attribute.Value, GartaNia.Fundamentals.Model.Setting.SettingEnum)
                                         End Select
                                     End If
 

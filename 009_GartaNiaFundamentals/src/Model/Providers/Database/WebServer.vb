@@ -44,12 +44,12 @@ Namespace Model.Providers.Database
     ''' Returns an empty list, never Nothing, when the customer has no web servers.
     ''' </summary>
     Public Overloads Overrides Function LoadByCustomerId(ByVal customerId As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.WebServer)
-      Dim mCol As New GartaNiaObjectList(Of LicenseManager.WebServer)
+      Dim mCol As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.LicenseManager.WebServer)
       Dim dr As WebServerLoadByCustomerId = Nothing
       Try
         dr = New WebServerLoadByCustomerId(WebServerLoadByCustomerId_DR(customerId))
         Do Until dr.Read = False
-          Dim Obj As New LicenseManager.WebServer(DatabaseProvider)
+          Dim Obj As New GartaNia.Fundamentals.Model.LicenseManager.WebServer(DatabaseProvider)
           FillProperties(Obj, dr)
           ' The result set has no CustomerId column, so each object takes the customerId argument
           ' instead.
@@ -91,7 +91,7 @@ Namespace Model.Providers.Database
       Try
         dr = New WebServerLoadById(WebServerLoadById_DR(webServerId))
         If dr.Read Then
-          LoadById = New LicenseManager.WebServer(DatabaseProvider)
+          LoadById = New GartaNia.Fundamentals.Model.LicenseManager.WebServer(DatabaseProvider)
           FillProperties(LoadById, dr)
         End If
       Finally

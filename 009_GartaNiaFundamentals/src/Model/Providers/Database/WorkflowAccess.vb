@@ -36,7 +36,7 @@ Public Class WorkflowAccess
         End If
 
         'validate from the licence server, empty the cache
-        Dim validatedWorkflowAccess As Workflow.WorkflowAccess = Nothing
+        Dim validatedWorkflowAccess As GartaNia.Fundamentals.Model.Workflow.WorkflowAccess = Nothing
         ' validatedWorkflowAccess is filled only when the result is Valid; on Invalid and Skipped
         ' it stays Nothing.
         Select Case ValidateByLicenseServer(loadedWorkflowAccess.Ticket, validatedWorkflowAccess)
@@ -94,7 +94,7 @@ Public Class WorkflowAccess
             ' instead of causing an immediate deletion.
             connectionFail = True
 
-            LogException.LogFromServer(DatabaseProvider, "Error validating workflow temporary license: " & vbNewLine & ex.ToString, True)
+            GartaNia.Fundamentals.Model.Log.LogException.LogFromServer(DatabaseProvider, "Error validating workflow temporary license: " & vbNewLine & ex.ToString, True)
         End Try
 
         If connectionFail Then
@@ -123,7 +123,7 @@ Public Class WorkflowAccess
                 ConnectionFailAtUtc = Nothing
                 Log("Validate connection failed. Validation failed")
                 ' cannot write log by transaction until committed
-                LogException.LogFromServer(DatabaseProvider, "Workflow temporary license validation timeout. Temporary license information removed from DB", False)
+                GartaNia.Fundamentals.Model.Log.LogException.LogFromServer(DatabaseProvider, "Workflow temporary license validation timeout. Temporary license information removed from DB", False)
             End If
         Else
             'successful communication
@@ -161,7 +161,7 @@ Public Class WorkflowAccess
     End Sub
 
     Public Overrides Function LoadById(workflowAccessId As Integer) As GartaNia.Fundamentals.Model.Workflow.WorkflowAccess
-        Dim myWorkflowAccess As Workflow.WorkflowAccess = Nothing
+        Dim myWorkflowAccess As GartaNia.Fundamentals.Model.Workflow.WorkflowAccess = Nothing
         Dim dr As WorkflowAccessLoadById = Nothing
         Try
             'base class Close will close this command
@@ -183,7 +183,7 @@ Public Class WorkflowAccess
     End Function
 
     Protected Overrides Function LoadActiveInternal() As GartaNia.Fundamentals.Model.Workflow.WorkflowAccess
-        Dim myWorkflowAccess As Workflow.WorkflowAccess = Nothing
+        Dim myWorkflowAccess As GartaNia.Fundamentals.Model.Workflow.WorkflowAccess = Nothing
         Dim dr As WorkflowAccessLoadActive = Nothing
         Try
             'base class Close will close this command

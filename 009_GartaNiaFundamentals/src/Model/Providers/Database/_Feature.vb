@@ -138,7 +138,7 @@ Namespace Model.Providers.Database
                 cm.ExecuteNonQuery()
                 cn.Close()
             Catch ex As Exception
-                Log.LogException.LogFromServer(DatabaseProvider, ex.ToString, True)
+                GartaNia.Fundamentals.Model.Log.LogException.LogFromServer(DatabaseProvider, ex.ToString, True)
             Finally
                 ' On success the connection was already closed in Try. This only covers a failure
                 ' after Open.
@@ -161,7 +161,7 @@ Namespace Model.Providers.Database
                 ' Return values stay readable after the connection is closed.
                 Return cm.Parameters("@existPreviousWeek").Value()
             Catch ex As Exception
-                Log.LogException.LogFromServer(DatabaseProvider, ex.ToString, True)
+                GartaNia.Fundamentals.Model.Log.LogException.LogFromServer(DatabaseProvider, ex.ToString, True)
                 ' A failed check reads the same as "no previous weeks".
                 Return False
             Finally
@@ -198,7 +198,7 @@ Namespace Model.Providers.Database
                 cn.Close()
                 Return cm.Parameters("@SuccessfullyTransfered").Value()
             Catch ex As Exception
-                Log.LogException.LogFromServer(DatabaseProvider, ex.ToString, True)
+                GartaNia.Fundamentals.Model.Log.LogException.LogFromServer(DatabaseProvider, ex.ToString, True)
                 ' Unlike Track, a failed transfer is logged and then rethrown to the caller.
                 Throw
             Finally
@@ -233,7 +233,7 @@ Namespace Model.Providers.Database
                 cn.Close()
                 Return cm.Parameters("@SuccessfullyTransfered").Value()
             Catch ex As Exception
-                Log.LogException.LogFromServer(DatabaseProvider, ex.ToString, True)
+                GartaNia.Fundamentals.Model.Log.LogException.LogFromServer(DatabaseProvider, ex.ToString, True)
                 Throw
             Finally
                 If cn.State = ConnectionState.Open Then cn.Close()
@@ -255,7 +255,7 @@ Namespace Model.Providers.Database
             Catch ex As Exception
                 ' Failures are logged and swallowed, so the counters may remain after this
                 ' returns.
-                Log.LogException.LogFromServer(DatabaseProvider, ex.ToString, True)
+                GartaNia.Fundamentals.Model.Log.LogException.LogFromServer(DatabaseProvider, ex.ToString, True)
             Finally
                 If cn.State = ConnectionState.Open Then cn.Close()
             End Try
@@ -277,7 +277,7 @@ Namespace Model.Providers.Database
             Catch ex As Exception
                 ' Failures are logged, not thrown. Rows read before the error are still returned,
                 ' so the list may be partial.
-                Log.LogException.LogFromServer(DatabaseProvider, ex.ToString, True)
+                GartaNia.Fundamentals.Model.Log.LogException.LogFromServer(DatabaseProvider, ex.ToString, True)
             Finally
                 If dr IsNot Nothing Then dr.Close()
             End Try

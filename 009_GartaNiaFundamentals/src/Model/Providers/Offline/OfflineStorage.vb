@@ -216,7 +216,7 @@ Namespace Model.Providers.Offline
         End Function
 
         Public Sub LoadFile(ByVal offlineObject As OfflineFile)
-            offlineObject.Content = File.ReadAllText(System.IO.Path.Combine(Me._Directory.FullName, offlineObject.Filename), Encoding.UTF8)
+            offlineObject.Content = System.IO.File.ReadAllText(System.IO.Path.Combine(Me._Directory.FullName, offlineObject.Filename), Encoding.UTF8)
         End Sub
 
         Public ReadOnly Property Files() As List(Of OfflineFile)
@@ -247,7 +247,7 @@ Namespace Model.Providers.Offline
         End Function
 
         Public Sub SaveFile(ByVal offlineObject As OfflineFile)
-            File.WriteAllText(System.IO.Path.Combine(Me._Directory.FullName, offlineObject.Filename), offlineObject.Content, Encoding.UTF8)
+            System.IO.File.WriteAllText(System.IO.Path.Combine(Me._Directory.FullName, offlineObject.Filename), offlineObject.Content, Encoding.UTF8)
         End Sub
 
         ''' <summary>
@@ -261,7 +261,7 @@ Namespace Model.Providers.Offline
                 Directory.CreateDirectory(folder)
             End If
 
-            File.WriteAllText(fileName, content, Encoding.UTF8)
+            System.IO.File.WriteAllText(fileName, content, Encoding.UTF8)
         End Sub
 
         ''' <summary>
@@ -277,7 +277,7 @@ Namespace Model.Providers.Offline
                 Throw New ArgumentNullException("provider")
             End If
 
-            SaveFile(Users.User.LoadAll(provider).ToXmlString, _
+            SaveFile(GartaNia.Fundamentals.Model.Users.User.LoadAll(provider).ToXmlString, _
                      System.IO.Path.Combine(path, "users.xml"))
         End Sub
 

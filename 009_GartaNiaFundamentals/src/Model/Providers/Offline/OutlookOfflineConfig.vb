@@ -74,7 +74,7 @@ Namespace Model.Providers.Offline
             Dim result As New GartaNiaDictionary(Of RootType, String)
 
             If Functions.File.FileExists(Me.ConfigFileName) Then
-                result = GartaNiaDictionary(Of RootType, String).FromXmlStringNew(File.ReadAllText(Me.ConfigFileName, Encoding.UTF8))
+                result = GartaNiaDictionary(Of RootType, String).FromXmlStringNew(System.IO.File.ReadAllText(Me.ConfigFileName, Encoding.UTF8))
             End If
 
             Return result
@@ -86,7 +86,7 @@ Namespace Model.Providers.Offline
             If Functions.File.FileExists(Me.ConfigFileName) Then
                 File.Delete(Me.ConfigFileName)
             End If
-            File.WriteAllText(Me.ConfigFileName, xmlString, Encoding.UTF8)
+            System.IO.File.WriteAllText(Me.ConfigFileName, xmlString, Encoding.UTF8)
         End Function
 
 #Region "IDisposable Support"

@@ -311,7 +311,7 @@ Namespace Model.Providers.WebService
         End Function
 
         ''' <summary>
-        ''' The element text is Base64, and Convert.FromBase64String throws FormatException if it is
+        ''' The element text is Base64, and System.Convert.FromBase64String throws FormatException if it is
         ''' not. Every 4 Base64 characters give 3 bytes, minus one for each trailing '='.
         ''' </summary>
         Public Overrides Function GetDocumentImage(ImageName As String) As Byte()

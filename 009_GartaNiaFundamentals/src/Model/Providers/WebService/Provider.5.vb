@@ -506,7 +506,7 @@ Namespace Model.Providers.WebService
         Public Overrides ReadOnly Property Address() As Providers.Users.Address
             Get
                 If _Address Is Nothing Then
-                    _Address = New Users.Address(Me)
+                    _Address = New WebService.Address(Me)
                 End If
                 Return _Address
             End Get
@@ -515,7 +515,7 @@ Namespace Model.Providers.WebService
         Public Overrides ReadOnly Property EmailAddress() As Providers.Users.EmailAddress
             Get
                 If _EmailAddress Is Nothing Then
-                    _EmailAddress = New Users.EmailAddress(Me)
+                    _EmailAddress = New WebService.EmailAddress(Me)
                 End If
                 Return _EmailAddress
             End Get
@@ -524,7 +524,7 @@ Namespace Model.Providers.WebService
         Public Overrides ReadOnly Property Phone() As Providers.Users.Phone
             Get
                 If _Phone Is Nothing Then
-                    _Phone = New Users.Phone(Me)
+                    _Phone = New WebService.Phone(Me)
                 End If
                 Return _Phone
             End Get
@@ -533,7 +533,7 @@ Namespace Model.Providers.WebService
         Public Overrides ReadOnly Property AddressType() As Providers.AddressBook.AddressType
             Get
                 If _AddressType Is Nothing Then
-                    _AddressType = New AddressBook.AddressType(Me)
+                    _AddressType = New WebService.AddressType(Me)
                 End If
                 Return _AddressType
             End Get
@@ -542,7 +542,7 @@ Namespace Model.Providers.WebService
         Public Overrides ReadOnly Property EmailAddressType() As Providers.AddressBook.EmailAddressType
             Get
                 If _EmailAddressType Is Nothing Then
-                    _EmailAddressType = New AddressBook.EmailAddressType(Me)
+                    _EmailAddressType = New WebService.EmailAddressType(Me)
                 End If
                 Return _EmailAddressType
             End Get
@@ -551,7 +551,7 @@ Namespace Model.Providers.WebService
         Public Overrides ReadOnly Property PhoneType() As Providers.AddressBook.PhoneType
             Get
                 If _PhoneType Is Nothing Then
-                    _PhoneType = New AddressBook.PhoneType(Me)
+                    _PhoneType = New WebService.PhoneType(Me)
                 End If
                 Return _PhoneType
             End Get
@@ -780,7 +780,7 @@ Namespace Model.Providers.WebService
         Public Overrides ReadOnly Property User As Providers.Users.User
             Get
                 If _User Is Nothing Then
-                    _User = New Users.User(Me)
+                    _User = New WebService.User(Me)
                 End If
                 Return _User
             End Get
@@ -789,7 +789,7 @@ Namespace Model.Providers.WebService
         Public Overrides ReadOnly Property Group As Providers.Users.Group
             Get
                 If _Group Is Nothing Then
-                    _Group = New Users.Group(Me)
+                    _Group = New WebService.Group(Me)
                 End If
                 Return _Group
             End Get
@@ -802,7 +802,7 @@ Namespace Model.Providers.WebService
         Public Overrides ReadOnly Property Contact As Providers.AddressBook.Contact
             Get
                 If _Contact Is Nothing Then
-                    _Contact = New AddressBook.Contact(Me)
+                    _Contact = New WebService.Contact(Me)
                 End If
                 Return _Contact
             End Get
@@ -812,7 +812,7 @@ Namespace Model.Providers.WebService
         Public Overrides ReadOnly Property CompanyPersonRelation As Providers.AddressBook.CompanyPersonRelation
             Get
                 If _CompanyPersonRelation Is Nothing Then
-                    _CompanyPersonRelation = New AddressBook.CompanyPersonRelation(Me)
+                    _CompanyPersonRelation = New WebService.CompanyPersonRelation(Me)
                 End If
                 Return _CompanyPersonRelation
             End Get

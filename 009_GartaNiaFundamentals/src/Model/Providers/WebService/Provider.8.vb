@@ -129,7 +129,7 @@ Namespace Model.Providers.WebService
 
 		Public Overrides ReadOnly Property ZipNode As Providers.GeneralZIP.ZipNode
 			Get
-				If _ZipNode Is Nothing Then _ZipNode = New GeneralZIP.ZipNode(Me)
+				If _ZipNode Is Nothing Then _ZipNode = New WebService.ZipNode(Me)
 				Return _ZipNode
 			End Get
 		End Property

@@ -131,7 +131,7 @@ Namespace Model.Providers.Webservice
                 Dim ids = response.ToString.Split(";".ToCharArray)
                 Dim contactIds = ids(0).Split(",".ToCharArray, StringSplitOptions.RemoveEmptyEntries)
 
-				' Any id that is not a valid integer makes Convert.ToInt32 throw, and the
+				' Any id that is not a valid integer makes System.Convert.ToInt32 throw, and the
 				' exception is not caught here.
 				Dim integerIds() As Integer = contactIds.Select(Function(s) System.Convert.ToInt32(s)).ToArray
 				' FromBinary keeps the DateTimeKind that the server encoded, so the returned date

@@ -59,7 +59,7 @@ Namespace Model.Providers.WebService
     ''' attribute is absent.
     ''' </summary>
     Protected Shared Function GetString(currentElement As System.Xml.XmlElement, attributeName As String, defaultValue As String) As String
-      Dim attribute As Xml.XmlAttribute = TryCast(currentElement.Attributes.GetNamedItem(attributeName), Xml.XmlAttribute)
+      Dim attribute As System.Xml.XmlAttribute = TryCast(currentElement.Attributes.GetNamedItem(attributeName), System.Xml.XmlAttribute)
       If attribute IsNot Nothing Then
         Return attribute.Value
       End If
@@ -130,7 +130,7 @@ Namespace Model.Providers.WebService
 
       Dim result As New GartaNiaObjectList(Of Model.Setting.Value)
 
-      Dim xml As New Xml.XmlDocument
+      Dim xml As New System.Xml.XmlDocument
       xml.LoadXml(response.ToString)
       ' The reply must contain an element directly under the root "object" element; the settings
       ' are its children.

@@ -23,7 +23,7 @@ Namespace Model.Providers.WebService
     Public Overrides Function LoadById(taskListId As Integer) As GartaNia.Fundamentals.Model.Notification.TaskList
       ' Võtab kõik tagastatud kirjed ja vastavalt tingimusele valib sobiva kirje
 
-      Dim result As Notification.TaskList
+      Dim result As GartaNia.Fundamentals.Model.Notification.TaskList
 
       Dim taskLists As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Notification.TaskList)
       ' The cached lookup's answer is returned as is, even when it is Nothing; the server is not

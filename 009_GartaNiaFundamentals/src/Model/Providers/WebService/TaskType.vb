@@ -23,7 +23,7 @@ Namespace Model.Providers.WebService
     Public Overrides Function LoadById(TaskTypeId As Integer) As GartaNia.Fundamentals.Model.Notification.TaskType
       ' Võtab kõik tagastatud kirjed ja vastavalt tingimusele valib sobiva kirje
 
-      Dim result As Notification.TaskType
+      Dim result As GartaNia.Fundamentals.Model.Notification.TaskType
       ' On the cached path result is set and falls through to the final Return; the server is not
       ' called and no fallback is tried.
       If Me.CacheExists Then

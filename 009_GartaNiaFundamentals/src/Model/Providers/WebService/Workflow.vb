@@ -100,7 +100,7 @@ Namespace Model.Providers.Webservice
         ''' <summary>
         ''' The service answers with one comma-separated string, e.g. "4,9,15" becomes {4, 9, 15}.
         ''' Empty entries are dropped, so an empty reply gives an empty array and "4,,9" gives {4,
-        ''' 9}. A non-numeric entry makes Convert.ToInt32 throw FormatException.
+        ''' 9}. A non-numeric entry makes System.Convert.ToInt32 throw FormatException.
         ''' </summary>
         Public Overrides Function LoadRelatedObjectTypeIds(workflowId As Integer, tableId As TableId) As Integer()
 

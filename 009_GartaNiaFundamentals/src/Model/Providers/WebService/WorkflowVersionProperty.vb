@@ -32,7 +32,7 @@ Namespace Model.Providers.Webservice
         ' check for it.
         Return Nothing
       Else
-        Return GartaNiaObjectList(Of Workflow.WorkflowVersionProperty).FromXmlString(Me.Provider.WorkflowVersionProperty, response.ToString)
+        Return GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Workflow.WorkflowVersionProperty).FromXmlString(Me.Provider.WorkflowVersionProperty, response.ToString)
       End If
     End Function
 

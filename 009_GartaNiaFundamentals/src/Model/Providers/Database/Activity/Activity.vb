@@ -47,7 +47,7 @@ Public Class Activity
             ' rows, the last one wins. When no activities matched, the count is read but not
             ' stored anywhere.
             While reader.Read
-                ' Convert.ToInt32 throws on DBNull, so the procedure must return a value here.
+                ' System.Convert.ToInt32 throws on DBNull, so the procedure must return a value here.
                 Dim totalCount As Integer = System.Convert.ToInt32(reader("FullRecordsCount"))
                 For Each item As GartaNia.Fundamentals.Model.Activity In retList
                     item.FullRecordsCount = totalCount

@@ -253,7 +253,7 @@ Namespace Model.Providers.Database.ConversationV2
                     End If
                 Catch ex As Exception
                     'not available maybe because user was created with password export and reset pwd then by some reason does not exist on the server
-                    LogException.LogFromServer(Me.Provider, ex, True)
+                    GartaNia.Fundamentals.Model.Log.LogException.LogFromServer(Me.Provider, ex, True)
 
                 End Try
 

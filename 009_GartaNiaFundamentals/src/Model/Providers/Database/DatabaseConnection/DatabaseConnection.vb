@@ -40,9 +40,9 @@ Namespace Model.Providers.Database.DatabaseConnection
       Return ObjectData
     End Function
 
-    Private Function DatabaseConnectioneLoadById_DR(connectionId As Integer) As SqlClient.SqlDataReader
-      Dim cn As New SqlClient.SqlConnection(Me.DatabaseProvider.ConnectionString)
-      Dim cm As New SqlClient.SqlCommand("DatabaseConnection_LoadById", cn)
+    Private Function DatabaseConnectioneLoadById_DR(connectionId As Integer) As Microsoft.Data.SqlClient.SqlDataReader
+      Dim cn As New Microsoft.Data.SqlClient.SqlConnection(Me.DatabaseProvider.ConnectionString)
+      Dim cm As New Microsoft.Data.SqlClient.SqlCommand("DatabaseConnection_LoadById", cn)
       cm.Parameters.Add("@ConnectionId", SqlDbType.Int).Value = connectionId
       cm.CommandType = CommandType.StoredProcedure
       cn.Open()
@@ -54,8 +54,8 @@ Namespace Model.Providers.Database.DatabaseConnection
     ''' provider.
     ''' </summary>
     Public Overrides Function Save(dbConnection As Model.DatabaseConnection.DatabaseConnection) As Integer
-      Dim cn As New SqlClient.SqlConnection(Me.DatabaseProvider.ConnectionString)
-      Dim cm As New SqlClient.SqlCommand("DatabaseConnection_Save", cn)
+      Dim cn As New Microsoft.Data.SqlClient.SqlConnection(Me.DatabaseProvider.ConnectionString)
+      Dim cm As New Microsoft.Data.SqlClient.SqlCommand("DatabaseConnection_Save", cn)
       Dim Result As Integer = 0
       Try
         With cm.Parameters
@@ -121,9 +121,9 @@ Namespace Model.Providers.Database.DatabaseConnection
       ObjectData.LastEditedByUserName = dr.LastEditedByUserName
     End Sub
 
-    Private Function DatabaseConnectioneLoadAll_DR() As SqlClient.SqlDataReader
-      Dim cn As New SqlClient.SqlConnection(Me.DatabaseProvider.ConnectionString)
-      Dim cm As New SqlClient.SqlCommand("DatabaseConnection_LoadAll", cn)
+    Private Function DatabaseConnectioneLoadAll_DR() As Microsoft.Data.SqlClient.SqlDataReader
+      Dim cn As New Microsoft.Data.SqlClient.SqlConnection(Me.DatabaseProvider.ConnectionString)
+      Dim cm As New Microsoft.Data.SqlClient.SqlCommand("DatabaseConnection_LoadAll", cn)
       cm.CommandType = CommandType.StoredProcedure
       cn.Open()
       Return cm.ExecuteReader(CommandBehavior.CloseConnection)
@@ -133,8 +133,8 @@ Namespace Model.Providers.Database.DatabaseConnection
     ''' Returns nothing, so the caller cannot tell whether a row was removed.
     ''' </summary>
     Public Overrides Sub Delete(connectionId As Integer)
-      Dim cn As New SqlClient.SqlConnection(Me.DatabaseProvider.ConnectionString)
-      Dim cm As New SqlClient.SqlCommand("DatabaseConnection_Delete", cn)
+      Dim cn As New Microsoft.Data.SqlClient.SqlConnection(Me.DatabaseProvider.ConnectionString)
+      Dim cm As New Microsoft.Data.SqlClient.SqlCommand("DatabaseConnection_Delete", cn)
       Try
         cm.Parameters.Add("@ConnectionId", SqlDbType.Int).Value = connectionId
 
@@ -152,7 +152,7 @@ Namespace Model.Providers.Database.DatabaseConnection
     ''' </summary>
     Public Overrides Function TestConnection(dbConnection As Model.DatabaseConnection.DatabaseConnection) As String
       Try
-        Dim cn As New SqlClient.SqlConnection(dbConnection.ConnectionString)
+        Dim cn As New Microsoft.Data.SqlClient.SqlConnection(dbConnection.ConnectionString)
         cn.Open()
         cn.Close()
       Catch ex As Exception
@@ -167,11 +167,11 @@ Namespace Model.Providers.Database.DatabaseConnection
     ''' </summary>
     Public Overrides Function ExecuteQuery(dbConnection As Model.DatabaseConnection.DatabaseConnection, queryString As String, ResultColumnCount As Integer) As Model.DatabaseConnection.QueryResultItem
       Dim Result As Model.DatabaseConnection.QueryResultItem = Model.DatabaseConnection.QueryResultItem.Create(Me.Provider)
-      Dim cn As New SqlClient.SqlConnection(dbConnection.ConnectionString)
+      Dim cn As New Microsoft.Data.SqlClient.SqlConnection(dbConnection.ConnectionString)
       Try
-        Dim cm As New SqlClient.SqlCommand(queryString, cn)
+        Dim cm As New Microsoft.Data.SqlClient.SqlCommand(queryString, cn)
         cn.Open()
-        Dim dr As SqlClient.SqlDataReader = cm.ExecuteReader
+        Dim dr As Microsoft.Data.SqlClient.SqlDataReader = cm.ExecuteReader
         While dr.Read
           Dim Row As New List(Of String)
           ' Reads only the first ResultColumnCount columns. If that number is zero or negative,
@@ -204,7 +204,7 @@ Namespace Model.Providers.Database.DatabaseConnection
     Private Class DatabaseConnectionLoadAll
       Inherits Provider.StoredProcedureWrapperBase
 
-      Public Sub New(dataReader As SqlClient.SqlDataReader)
+      Public Sub New(dataReader As Microsoft.Data.SqlClient.SqlDataReader)
         MyBase.New(dataReader)
       End Sub
 

@@ -80,7 +80,7 @@ Namespace Model.Providers.Database.DocumentsAndFiles
         ''' </summary>
         Private Sub FillProperties(ByVal fileReportDictionary As GartaNiaDictionary(Of TableId, GartaNiaDictionary(Of Integer, Model.DocumentsAndFiles.FileReportObject)), ByVal dr As LoadAllNotesDR, ByRef fileReportObjectList As GartaNiaObjectList(Of Model.DocumentsAndFiles.FileReportObject))
 
-            Dim newNote As GartaNia.Fundamentals.Model.Note = Note.Create(DatabaseProvider)
+            Dim newNote As GartaNia.Fundamentals.Model.Note = Global.GartaNia.Fundamentals.Model.Note.Create(DatabaseProvider)
             ' Only this loader passes the subject and body through Note.XMLDecode; the folder and
             ' document note loaders store them as read.
             newNote.Subject = Note.XMLDecode(dr.Note_Subject)
@@ -304,12 +304,12 @@ Namespace Model.Providers.Database.DocumentsAndFiles
         ''' attaches it to the report object for the row's table and object.
         ''' </summary>
         Private Sub FillProperties(ByVal fileReportDictionary As GartaNiaDictionary(Of TableId, GartaNiaDictionary(Of Integer, Model.DocumentsAndFiles.FileReportObject)), ByVal dr As LoadTasksDR, ByRef fileReportObjectList As GartaNiaObjectList(Of Model.DocumentsAndFiles.FileReportObject))
-            Dim newNotification As Notification.Notification = TaskNotification.Create(DatabaseProvider)
+            Dim newNotification As GartaNia.Fundamentals.Model.Notification.Notification = TaskNotification.Create(DatabaseProvider)
             newNotification.Subject = dr.Notification_Subject
             ' An AssignedTo of 0 is reported as not assigned. A new UserInformation whose display
             ' name is the @Report_NotAssigned label stands in, and LoadById is not called with 0.
             If dr.Notification_AssignedTo = 0 Then
-                Dim notAssignedUser As GartaNia.Fundamentals.Model.Users.UserInformation = UserInformation.Create(DatabaseProvider)
+                Dim notAssignedUser As GartaNia.Fundamentals.Model.Users.UserInformation = Global.GartaNia.Fundamentals.Model.Users.UserInformation.Create(DatabaseProvider)
                 notAssignedUser.DisplayName = Fundamentals.Label.GetLabel("@Report_NotAssigned", DatabaseProvider)
                 DirectCast(newNotification, TaskNotification).AssignedTo = notAssignedUser
             Else
@@ -500,7 +500,7 @@ Namespace Model.Providers.Database.DocumentsAndFiles
         End Function
         Private Sub FillProperties(ByVal fileReportDictionary As GartaNiaDictionary(Of TableId, GartaNiaDictionary(Of Integer, Model.DocumentsAndFiles.FileReportObject)), ByVal dr As LoadFileFolderNotesDR, ByRef fileReportObjectList As GartaNiaObjectList(Of Model.DocumentsAndFiles.FileReportObject))
 
-            Dim newNote As GartaNia.Fundamentals.Model.Note = Note.Create(DatabaseProvider)
+            Dim newNote As GartaNia.Fundamentals.Model.Note = Global.GartaNia.Fundamentals.Model.Note.Create(DatabaseProvider)
             newNote.Subject = dr.Note_Subject
             newNote.Body = dr.Note_Body
             newNote.Edited = dr.Note_LastEdited
@@ -679,7 +679,7 @@ Namespace Model.Providers.Database.DocumentsAndFiles
         ''' here is a document.
         ''' </summary>
         Private Sub FillProperties(ByVal fileReportDicrionary As GartaNiaDictionary(Of Integer, Model.DocumentsAndFiles.FileReportObject), ByVal dr As LoadDocumentNotesDR, ByRef fileReportObjectList As GartaNiaObjectList(Of Model.DocumentsAndFiles.FileReportObject))
-            Dim newNote As GartaNia.Fundamentals.Model.Note = Note.Create(DatabaseProvider)
+            Dim newNote As GartaNia.Fundamentals.Model.Note = Global.GartaNia.Fundamentals.Model.Note.Create(DatabaseProvider)
             newNote.Subject = dr.Note_Subject
             newNote.Body = dr.Note_Body
             newNote.Edited = dr.Note_LastEdited

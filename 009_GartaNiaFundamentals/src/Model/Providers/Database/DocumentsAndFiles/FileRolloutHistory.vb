@@ -304,7 +304,7 @@ Namespace Model.Providers.Database.DocumentsAndFiles
         ' The FileTypeId is put in the message so a logged failure can be traced to the file type
         ' being rolled out.
         Dim msg As String = String.Format("Error in DB provider of FileRolloutHistory.Save for FileTypeId: {0}", fileRolloutHistory.FileTypeId.ToString)
-        Log.LogException.LogFromService(DatabaseProvider, msg & vbNewLine & ex.ToString, GartaNia.Fundamentals.Model.Log.ExceptionType.Client)
+        GartaNia.Fundamentals.Model.Log.LogException.LogFromService(DatabaseProvider, msg & vbNewLine & ex.ToString, GartaNia.Fundamentals.Model.Log.ExceptionType.Client)
       Finally
         ' Closing in Finally releases the connection whether the procedure ran or threw.
         con.Close()

@@ -421,7 +421,7 @@ Namespace Model.Providers.Database.LetterMailing
         ''' </summary>
         Private Sub UpdateParts(contact As Contact, changedParts As GartaNiaDictionary(Of Integer, GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Part.Part)))
             'We have to avoid getting partnames etc. so we cannot use the parts from LoadAllPersons and LoadAllCompanies
-            For Each part As Part.Part In contact.Parts(False)
+            For Each part As GartaNia.Fundamentals.Model.Part.Part In contact.Parts(False)
                 ' Every part with a matching FormFieldId is deleted, not just the first one. A
                 ' contact that holds three parts for field 7 loses all three before the new list
                 ' for field 7 is saved.
@@ -432,7 +432,7 @@ Namespace Model.Providers.Database.LetterMailing
             For Each formFieldId As Integer In changedParts.Keys
                 Dim list = changedParts.Item(formFieldId)
                 If list Is Nothing OrElse list.Count = 0 Then Continue For
-                For Each part As Part.Part In list
+                For Each part As GartaNia.Fundamentals.Model.Part.Part In list
                     ' The same Part objects are reused for every contact. PartId is cleared before
                     ' each save so that the id written during the previous contact's save is not
                     ' carried over. After the loop the objects hold the last contact's RecordId.
@@ -531,7 +531,7 @@ Namespace Model.Providers.Database.LetterMailing
             objectData.PartList =
                 Provider.Part.LoadByParent(objectData.ContactId, TableId.Contact, False, False)
             If objectData.PartList Is Nothing Then objectData.PartList =
-                New GartaNiaObjectList(Of Part.Part)
+                New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Part.Part)
 
             ' Each person row triggers separate phone and email lookups while the list's reader is
             ' still open. A list of 200 persons therefore makes 400 extra calls, plus the part
@@ -764,7 +764,7 @@ Namespace Model.Providers.Database.LetterMailing
             objectData.PartList =
                 Provider.Part.LoadByParent(objectData.ContactId, TableId.Contact, False, False)
             If objectData.PartList Is Nothing Then objectData.PartList =
-                New GartaNiaObjectList(Of Part.Part)
+                New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Part.Part)
         End Sub
 
         Private Function LetterMailingList_LoadAllCompanies_DR(letterMailingListId As Integer) As SqlClient.SqlDataReader
@@ -971,7 +971,7 @@ Namespace Model.Providers.Database.LetterMailing
                     If loadCompanyName AndAlso dr.TableId = TableId.Person Then
                         ' This copies the value read from CompanyName into CompanyNameStandalone,
                         ' and it happens only when the caller passes loadCompanyName.
-                        CType(objectData, AddressBook.Person).CompanyNameStandalone = CType(objectData, AddressBook.Person).CompanyName
+                        CType(objectData, GartaNia.Fundamentals.Model.AddressBook.Person).CompanyNameStandalone = CType(objectData, GartaNia.Fundamentals.Model.AddressBook.Person).CompanyName
                     End If
                     objectList.Add(objectData)
                 End While
@@ -1004,17 +1004,17 @@ Namespace Model.Providers.Database.LetterMailing
 
             ' CPR is set only on persons and CVR only on companies. The reader still requires both
             ' columns in every row of the result set.
-            If TypeOf objectData Is AddressBook.Person Then
-                CType(objectData, AddressBook.Person).CPR = dr.Cpr
-            ElseIf TypeOf objectData Is AddressBook.Company Then
-                CType(objectData, AddressBook.Company).CVR = dr.CVR
+            If TypeOf objectData Is GartaNia.Fundamentals.Model.AddressBook.Person Then
+                CType(objectData, GartaNia.Fundamentals.Model.AddressBook.Person).CPR = dr.Cpr
+            ElseIf TypeOf objectData Is GartaNia.Fundamentals.Model.AddressBook.Company Then
+                CType(objectData, GartaNia.Fundamentals.Model.AddressBook.Company).CVR = dr.CVR
             End If
 
             ' Parts are looked up under TableId.Contact for both persons and companies. The
             ' type-specific table id is not used here.
             objectData.PartList =
                 Provider.Part.LoadByParent(objectData.ContactId, TableId.Contact, False, False)
-            If objectData.PartList Is Nothing Then objectData.PartList = New GartaNiaObjectList(Of Part.Part)
+            If objectData.PartList Is Nothing Then objectData.PartList = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Part.Part)
 
         End Sub
 

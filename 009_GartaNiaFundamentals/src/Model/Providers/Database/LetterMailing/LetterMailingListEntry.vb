@@ -169,7 +169,7 @@ Namespace Model.Providers.Database.LetterMailing
         ' A sender id of zero or below is never looked up. The display name is empty in that case,
         ' and also when the lookup returns Nothing.
         If (dr.Sender > 0) Then
-          senderInformation = UserInformation.LoadById(Me.Provider, dr.Sender)
+          senderInformation = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.Sender)
         End If
         If senderInformation IsNot Nothing Then
           .Sender_DisplayName = senderInformation.DisplayName
@@ -306,7 +306,7 @@ Namespace Model.Providers.Database.LetterMailing
         .Sender = dr.Sender
         Dim senderInformation As GartaNia.Fundamentals.Model.Users.UserInformation = Nothing
         If (dr.Sender > 0) Then
-          senderInformation = UserInformation.LoadById(Me.Provider, dr.Sender)
+          senderInformation = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.Sender)
         End If
         If senderInformation IsNot Nothing Then
           .Sender_DisplayName = senderInformation.DisplayName
@@ -399,7 +399,7 @@ Namespace Model.Providers.Database.LetterMailing
 
       ' The reset comes first so an entry never keeps an address from before. Any priority value
       ' not handled below also ends as Unknown.
-      letterMailingListEntry.AddressType = AddressType.Unknown
+      letterMailingListEntry.AddressType = Global.GartaNia.Fundamentals.Enums.AddressType.Unknown
       letterMailingListEntry.Address = Nothing
       Select Case letterMailingListEntry.AddressPriority
         ' For a company, its own address wins and its primary person's address is the fallback.
@@ -408,12 +408,12 @@ Namespace Model.Providers.Database.LetterMailing
         Case AddressPriority.CompanyContact
           If letterMailingListEntry.Contact.TableId = TableId.tblAdrContacts Then ' Company contact
             If letterMailingListEntry.Contact.HasPrimaryAddress Then
-              letterMailingListEntry.AddressType = AddressType.CompanyAddress
+              letterMailingListEntry.AddressType = Global.GartaNia.Fundamentals.Enums.AddressType.CompanyAddress
               letterMailingListEntry.Address = letterMailingListEntry.Contact.PrimaryAddress
             Else
               If DirectCast(letterMailingListEntry.Contact, Company).HasPrimaryPerson Then
                 If DirectCast(letterMailingListEntry.Contact, Company).PrimaryPerson.HasPrimaryAddress Then
-                  letterMailingListEntry.AddressType = AddressType.PrimaryPersonAddress
+                  letterMailingListEntry.AddressType = Global.GartaNia.Fundamentals.Enums.AddressType.PrimaryPersonAddress
                   letterMailingListEntry.Address = DirectCast(letterMailingListEntry.Contact, Company).PrimaryPerson.PrimaryAddress
                 End If
               End If
@@ -421,10 +421,10 @@ Namespace Model.Providers.Database.LetterMailing
           Else
             If DirectCast(letterMailingListEntry.Contact, Person).HasPrimaryCompany AndAlso _
                DirectCast(letterMailingListEntry.Contact, Person).PrimaryCompany.HasPrimaryAddress Then
-              letterMailingListEntry.AddressType = AddressType.ParentCompanyAddress
+              letterMailingListEntry.AddressType = Global.GartaNia.Fundamentals.Enums.AddressType.ParentCompanyAddress
               letterMailingListEntry.Address = DirectCast(letterMailingListEntry.Contact, Person).PrimaryCompany.PrimaryAddress
             ElseIf letterMailingListEntry.Contact.HasPrimaryAddress Then
-              letterMailingListEntry.AddressType = AddressType.PersonAddress
+              letterMailingListEntry.AddressType = Global.GartaNia.Fundamentals.Enums.AddressType.PersonAddress
               letterMailingListEntry.Address = letterMailingListEntry.Contact.PrimaryAddress
             End If
           End If
@@ -433,7 +433,7 @@ Namespace Model.Providers.Database.LetterMailing
         Case AddressPriority.Company
           If letterMailingListEntry.Contact.TableId = TableId.tblAdrContacts Then ' Company contact
             If letterMailingListEntry.Contact.HasPrimaryAddress Then
-              letterMailingListEntry.AddressType = AddressType.CompanyAddress
+              letterMailingListEntry.AddressType = Global.GartaNia.Fundamentals.Enums.AddressType.CompanyAddress
               letterMailingListEntry.Address = letterMailingListEntry.Contact.PrimaryAddress
             End If
           Else
@@ -442,12 +442,12 @@ Namespace Model.Providers.Database.LetterMailing
             ' under CompanyContact the same person gets PersonAddress.
             If DirectCast(letterMailingListEntry.Contact, Person).HasPrimaryCompany Then
               If DirectCast(letterMailingListEntry.Contact, Person).PrimaryCompany.HasPrimaryAddress Then
-                letterMailingListEntry.AddressType = AddressType.ParentCompanyAddress
+                letterMailingListEntry.AddressType = Global.GartaNia.Fundamentals.Enums.AddressType.ParentCompanyAddress
                 letterMailingListEntry.Address = DirectCast(letterMailingListEntry.Contact, Person).PrimaryCompany.PrimaryAddress
               End If
             Else
               If letterMailingListEntry.Contact.HasPrimaryAddress Then
-                letterMailingListEntry.AddressType = AddressType.PersonAddress
+                letterMailingListEntry.AddressType = Global.GartaNia.Fundamentals.Enums.AddressType.PersonAddress
                 letterMailingListEntry.Address = letterMailingListEntry.Contact.PrimaryAddress
               End If
             End If
@@ -460,23 +460,23 @@ Namespace Model.Providers.Database.LetterMailing
             ' address is used only when there is no primary person.
             If DirectCast(letterMailingListEntry.Contact, Company).HasPrimaryPerson Then
               If DirectCast(letterMailingListEntry.Contact, Company).PrimaryPerson.HasPrimaryAddress Then
-                letterMailingListEntry.AddressType = AddressType.PrimaryPersonAddress
+                letterMailingListEntry.AddressType = Global.GartaNia.Fundamentals.Enums.AddressType.PrimaryPersonAddress
                 letterMailingListEntry.Address = DirectCast(letterMailingListEntry.Contact, Company).PrimaryPerson.PrimaryAddress
               End If
             Else
               If letterMailingListEntry.Contact.HasPrimaryAddress Then
-                letterMailingListEntry.AddressType = AddressType.CompanyAddress
+                letterMailingListEntry.AddressType = Global.GartaNia.Fundamentals.Enums.AddressType.CompanyAddress
                 letterMailingListEntry.Address = letterMailingListEntry.Contact.PrimaryAddress
               End If
             End If
           Else
             If letterMailingListEntry.Contact.HasPrimaryAddress Then
-              letterMailingListEntry.AddressType = AddressType.PersonAddress
+              letterMailingListEntry.AddressType = Global.GartaNia.Fundamentals.Enums.AddressType.PersonAddress
               letterMailingListEntry.Address = letterMailingListEntry.Contact.PrimaryAddress
             Else
               If DirectCast(letterMailingListEntry.Contact, Person).HasPrimaryCompany Then
                 If DirectCast(letterMailingListEntry.Contact, Person).PrimaryCompany.HasPrimaryAddress Then
-                  letterMailingListEntry.AddressType = AddressType.ParentCompanyAddress
+                  letterMailingListEntry.AddressType = Global.GartaNia.Fundamentals.Enums.AddressType.ParentCompanyAddress
                   letterMailingListEntry.Address = DirectCast(letterMailingListEntry.Contact, Person).PrimaryCompany.PrimaryAddress
                 End If
               End If

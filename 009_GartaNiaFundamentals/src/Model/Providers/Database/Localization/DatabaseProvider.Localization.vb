@@ -52,7 +52,7 @@ Namespace Model.Providers.Database.Localization
                 ' Timing and memory are measured only when the debug file exists.
                 ' GC.GetTotalMemory(True) forces a full collection before and after, which adds to
                 ' the cost of this path.
-                If General.Debug_CheckExistsDebugFile("DEBUG_13676602.txt") Then
+                If Global.GartaNia.Fundamentals.Model.General.Debug_CheckExistsDebugFile("DEBUG_13676602.txt") Then
                     _StartMemory = GC.GetTotalMemory(True)
                     _PerformDebug = True
                 End If
@@ -79,7 +79,7 @@ Namespace Model.Providers.Database.Localization
                                                    _MemUsed.ToString("N0"),
                                                    _LabelList.Count.ToString("N0")))
 
-                        General.Debug_CheckExistsDebugFileAndTrackToIt(_DebugText.ToString(), "DEBUG_13676602.txt")
+                        Global.GartaNia.Fundamentals.Model.General.Debug_CheckExistsDebugFileAndTrackToIt(_DebugText.ToString(), "DEBUG_13676602.txt")
                     Catch ex As Exception
 
                     End Try
@@ -748,7 +748,7 @@ Namespace Model.Providers.Database.Localization
                     ' than a plain throw, so the wrapping in SynchronizeXMLAndDataBaseLabels only
                     ' sees it if that call throws.
                     Dim ExNew As New Exception("Debug exception in method SynchronizeLabelItem", ex)
-                    Log.LogException.ThrowDebugExceptionFromClient(Provider, ExNew, True)
+                    Global.GartaNia.Fundamentals.Model.Log.LogException.ThrowDebugExceptionFromClient(Provider, ExNew, True)
                 Finally
                     _Connection.Close()
 

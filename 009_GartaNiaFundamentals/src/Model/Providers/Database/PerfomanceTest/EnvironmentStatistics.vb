@@ -224,7 +224,7 @@ Public Class EnvironmentStatistics
         Catch ex As Exception
             ' The full exception text is logged before -1 is returned, so callers see only the
             ' code.
-            Log.LogException.LogFromClient(DatabaseProvider, ex.ToString, True)
+            GartaNia.Fundamentals.Model.Log.LogException.LogFromClient(DatabaseProvider, ex.ToString, True)
             Return -1
         Finally
             connection.Close()

@@ -116,7 +116,7 @@ Namespace Model.Providers.Database.PerfomanceTest
                 End With
                 dnConnection.Open()
                 dnCommand.ExecuteNonQuery()
-                ' Convert.ToInt32 throws on DBNull, so the procedure must always set @DurationMS.
+                ' System.Convert.ToInt32 throws on DBNull, so the procedure must always set @DurationMS.
                 ' Otherwise the test is reported as Failed even though the rows were inserted.
                 Dim Duration As Integer = System.Convert.ToInt32(dnCommand.Parameters("@DurationMS").Value)
                 Dim PCName As String = System.Convert.ToString(dnCommand.Parameters("@PCName").Value)
@@ -126,7 +126,7 @@ Namespace Model.Providers.Database.PerfomanceTest
                 PerfomanceTestResult.Duration = Duration
             Catch ex As Exception
                 Dim ex2 As Exception = New Exception("Exception in method DataBaseInsert", ex)
-                Log.LogException.LogFromServer(DatabaseProvider, ex2, True)
+                GartaNia.Fundamentals.Model.Log.LogException.LogFromServer(DatabaseProvider, ex2, True)
                 PerfomanceTestResult.TestResultType = Fundamentals.Model.PerfomanceTest.PerfomanceTestResult.TypeTestResult.Failed
             Finally
                 dnConnection.Close()
@@ -199,7 +199,7 @@ Namespace Model.Providers.Database.PerfomanceTest
                 PerfomanceTestResult.Duration = Duration
             Catch ex As Exception
                 Dim ex2 As Exception = New Exception("Exception in method DataBaseQueryLike", ex)
-                Log.LogException.LogFromServer(Provider, ex2, True)
+                GartaNia.Fundamentals.Model.Log.LogException.LogFromServer(Provider, ex2, True)
                 PerfomanceTestResult.TestResultType = Fundamentals.Model.PerfomanceTest.PerfomanceTestResult.TypeTestResult.Failed
             Finally
                 dnConnection.Close()
@@ -278,7 +278,7 @@ Namespace Model.Providers.Database.PerfomanceTest
                 End While
             Catch ex As Exception
                 Dim ex2 As Exception = New Exception("Exception in method DataBaseLoadAll", ex)
-                Log.LogException.LogFromServer(Provider, ex2, True)
+                GartaNia.Fundamentals.Model.Log.LogException.LogFromServer(Provider, ex2, True)
                 PerfomanceTestResult.TestResultType = Fundamentals.Model.PerfomanceTest.PerfomanceTestResult.TypeTestResult.Failed
             Finally
                 ' The reader was opened with CloseConnection, so closing either object releases
@@ -378,7 +378,7 @@ Namespace Model.Providers.Database.PerfomanceTest
                 ContactLoadFilteredCount_DR(TableId, contactListId, letter, totalContactsInList, totalContactsInLetter, visibleContactsInList, visibleContactsInLetter, canViewDisabledContacts)
             Catch ex As Exception
                 Dim ex2 As Exception = New Exception("Exception in method AddressBookHeavySelect", ex)
-                Log.LogException.LogFromServer(DatabaseProvider, ex2, True)
+                GartaNia.Fundamentals.Model.Log.LogException.LogFromServer(DatabaseProvider, ex2, True)
                 PerfomanceTestResult.TestResultType = Fundamentals.Model.PerfomanceTest.PerfomanceTestResult.TypeTestResult.Failed
             End Try
             Dim Duration As TimeSpan = New TimeSpan

@@ -191,7 +191,7 @@ Namespace Model.Providers.Database.Signing
         Return countDeleted
       Catch ex As Exception
         Dim exceptionText As String = "Error in DeleteObsolete envelopes"
-        LogException.LogFromService(DatabaseProvider, exceptionText + vbCrLf + ex.ToString, ExceptionType.BaseService)
+        GartaNia.Fundamentals.Model.Log.LogException.LogFromService(DatabaseProvider, exceptionText + vbCrLf + ex.ToString, ExceptionType.BaseService)
         countDeleted = 0
       Finally
         If Connection IsNot Nothing Then
@@ -430,7 +430,7 @@ Namespace Model.Providers.Database.Signing
         End While
       Catch ex As Exception
         Const exceptionText As String = "106515: Exception in LoadActive (load ActiveEnvelopes)"
-        LogException.LogFromService(DatabaseProvider, exceptionText + vbCrLf + ex.ToString, ExceptionType.SigningService)
+        GartaNia.Fundamentals.Model.Log.LogException.LogFromService(DatabaseProvider, exceptionText + vbCrLf + ex.ToString, ExceptionType.SigningService)
       Finally
         If dr IsNot Nothing Then
           dr.Close()
@@ -446,7 +446,7 @@ Namespace Model.Providers.Database.Signing
         Next
       Catch ex As Exception
         Const exceptionText As String = "106515: Exception in LoadActive (load Signers)"
-        LogException.LogFromService(DatabaseProvider, exceptionText + vbCrLf + ex.ToString, ExceptionType.SigningService)
+        GartaNia.Fundamentals.Model.Log.LogException.LogFromService(DatabaseProvider, exceptionText + vbCrLf + ex.ToString, ExceptionType.SigningService)
       End Try
 
       Return objectList
@@ -466,7 +466,7 @@ Namespace Model.Providers.Database.Signing
       ' localized "@DeletedUser" label is used instead. A CreatedBy of zero or less leaves
       ' CreatedByName unset.
       If objectData.CreatedById > 0 Then
-        Dim usrInfo As GartaNia.Fundamentals.Model.Users.UserInformation = UserInformation.LoadById(Provider, objectData.CreatedById)
+        Dim usrInfo As GartaNia.Fundamentals.Model.Users.UserInformation = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, objectData.CreatedById)
         If Not usrInfo Is Nothing Then
           objectData.CreatedByName = usrInfo.DisplayName
         Else
@@ -696,7 +696,7 @@ Namespace Model.Providers.Database.Signing
       objectData.EnvelopeId = New Guid(dr.EnvelopeId)
       objectData.CreatedById = dr.CreatedBy
       If objectData.CreatedById > 0 Then
-        Dim usrInfo As GartaNia.Fundamentals.Model.Users.UserInformation = UserInformation.LoadById(Provider, objectData.CreatedById)
+        Dim usrInfo As GartaNia.Fundamentals.Model.Users.UserInformation = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, objectData.CreatedById)
         If Not usrInfo Is Nothing Then
           objectData.CreatedByName = usrInfo.DisplayName
         Else
@@ -1104,7 +1104,7 @@ Namespace Model.Providers.Database.Signing
       objectData.EnvelopeId = New Guid(dr.EnvelopeId)
       objectData.CreatedById = dr.CreatedBy
       If objectData.CreatedById > 0 Then
-        Dim usrInfo As GartaNia.Fundamentals.Model.Users.UserInformation = UserInformation.LoadById(Provider, objectData.CreatedById)
+        Dim usrInfo As GartaNia.Fundamentals.Model.Users.UserInformation = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, objectData.CreatedById)
         If Not usrInfo Is Nothing Then
           objectData.CreatedByName = usrInfo.DisplayName
         Else
@@ -1309,7 +1309,7 @@ Namespace Model.Providers.Database.Signing
       objectData.EnvelopeId = New Guid(dr.EnvelopeId)
       objectData.CreatedById = dr.CreatedBy
       If objectData.CreatedById > 0 Then
-        Dim usrInfo As GartaNia.Fundamentals.Model.Users.UserInformation = UserInformation.LoadById(Provider, objectData.CreatedById)
+        Dim usrInfo As GartaNia.Fundamentals.Model.Users.UserInformation = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, objectData.CreatedById)
         If Not usrInfo Is Nothing Then
           objectData.CreatedByName = usrInfo.DisplayName
         Else

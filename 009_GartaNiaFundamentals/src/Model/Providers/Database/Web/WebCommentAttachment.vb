@@ -997,7 +997,7 @@ Namespace Model.Providers.Database.Web
                 Get
                     ' DocumentType is cast from an integer without checking, like the other enum
                     ' columns.
-                    Return CType(GartaNiaDB.GetInteger(_DocumentType), DocumentType)
+                    Return CType(GartaNiaDB.GetInteger(_DocumentType), Enums.DocumentType)
                 End Get
             End Property
 
@@ -1218,7 +1218,7 @@ Namespace Model.Providers.Database.Web
 
             Public ReadOnly Property DocumentType As DocumentType
                 Get
-                    Return CType(GartaNiaDB.GetInteger(_DocumentType), DocumentType)
+                    Return CType(GartaNiaDB.GetInteger(_DocumentType), Enums.DocumentType)
                 End Get
             End Property
         End Class

@@ -67,7 +67,7 @@ Namespace Model.Providers.WebService.ConversationV2
                     ' trace. The parse exception is kept as the inner exception.
                     Dim feedBackMessage As String = String.Format("13447401: Exception in process of handle responce" & vbCrLf & "LoadByRecordIdAndType wrong MainPartOfResponse: recordId: {0}, tableId: {1}", recordId.ToString, CInt(tableId).ToString) & vbCrLf & Environment.StackTrace
                     Dim exToLog As New Exception(feedBackMessage, ex)
-                    Log.LogException.LogFromServer(Provider, exToLog, True)
+                    GartaNia.Fundamentals.Model.Log.LogException.LogFromServer(Provider, exToLog, True)
                 Catch exInCatch As Exception
                 End Try
             End Try
@@ -101,7 +101,7 @@ Namespace Model.Providers.WebService.ConversationV2
                     ' returned.
                     conversationLoadingInfo = Model.ConversationV2.ConversationLoadingInfo.UnPackXml(WebServiceProvider, responseFeedbackMessageStr)
                 Catch ex As Exception
-                    Log.LogException.LogFromServer(Provider, ex, True)
+                    GartaNia.Fundamentals.Model.Log.LogException.LogFromServer(Provider, ex, True)
                 End Try
             End If
             Dim toReturn As New GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Model.ConversationV2.Conversation)
@@ -115,7 +115,7 @@ Namespace Model.Providers.WebService.ConversationV2
                         ' failures searchable together in the server log.
                         Dim feedBackMessage As String = String.Format("13447401: Exception in process of handle responce" & vbCrLf & "LoadByParentAndPaging wrong MainPartOfResponse: recordId: {0}, tableId: {1}", recordId.ToString, CInt(tableId).ToString) & vbCrLf & Environment.StackTrace
                         Dim exToLog As New Exception(feedBackMessage, ex)
-                        Log.LogException.LogFromServer(Provider, exToLog, True)
+                        GartaNia.Fundamentals.Model.Log.LogException.LogFromServer(Provider, exToLog, True)
                         ' When no loading info came back, a new one is created to carry the error
                         ' text to the caller. Existing info is kept and does not receive the text.
                         If conversationLoadingInfo Is Nothing Then
