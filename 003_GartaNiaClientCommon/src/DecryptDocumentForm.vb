@@ -55,7 +55,7 @@ Partial Public Class DecryptDocumentForm
     Private Sub New()
         'The InitializeComponent() needs to be called before using any methods of the form
         InitializeComponent()
-        Me.Icon = GetGartaNiaIcon
+        Me.Icon = MyApplication.GetGartaNiaIcon
         Me.TopMost = True
     End Sub
 

@@ -121,7 +121,7 @@ Public Class DistributionPane
                     ' Fields load only when the last check reported Available. Any other result
                     ' counts as a failed attempt.
                     If ConnectionCheckLastResult = Provider.CheckWebServerResult.Available Then
-                        Dim fields As GartaNiaObjectList(Of Field) = MetaForms.Field.LoadFieldsForDocumentDistribution(MyApplication.Provider)
+                        Dim fields As GartaNiaObjectList(Of Fundamentals.Model.MetaForms.Field) = Fundamentals.Model.MetaForms.Field.LoadFieldsForDocumentDistribution(MyApplication.Provider)
 
                         Dim builtinFieldsDescriptionsGroup As New System.Windows.Forms.ListViewGroup(Label.GetLabel("@newdesigner_buildinfileds"))
                         Dim _dictionaryEntryDescriptionsGroup As New System.Windows.Forms.ListViewGroup(Label.GetLabel("@MF_CustomFields"))

@@ -120,7 +120,7 @@ Partial Public Class ImportEMail
     End Function
 
     Public Shared Sub ExceptionHandle(ex As Exception, isTryCatched As Boolean)
-        Log.LogException.LogFromOutlook(MyApplication.Provider, ex, isTryCatched)
+        Fundamentals.Model.Log.LogException.LogFromOutlook(MyApplication.Provider, ex, isTryCatched)
     End Sub
 
     ''' <summary>
@@ -129,7 +129,7 @@ Partial Public Class ImportEMail
     Public Shared Sub ExceptionHandle(exceptionMessage As String, isTryCatched As Boolean)
         If Not String.IsNullOrEmpty(exceptionMessage) Then
             Dim ex As New Exception(exceptionMessage)
-            Log.LogException.LogFromOutlook(MyApplication.Provider, ex, isTryCatched)
+            Fundamentals.Model.Log.LogException.LogFromOutlook(MyApplication.Provider, ex, isTryCatched)
         End If
     End Sub
 #End Region

@@ -218,7 +218,7 @@ Partial Public Class ImportEMail
         For Each item In exclusionList
             ' Both the pattern and the file name are lowercased, so matching ignores case. IsMatch
             ' is unanchored, so a pattern hits anywhere in the name unless it uses ^ or $.
-            Dim exclusionRegex As New Text.RegularExpressions.Regex(item.Pattern.ToLower())
+            Dim exclusionRegex As New System.Text.RegularExpressions.Regex(item.Pattern.ToLower())
 
             If exclusionRegex.IsMatch(attName.ToLower()) Then
                 Return True

@@ -9,7 +9,7 @@ Partial Public Class ImportEMail
 
 #Region "Refresh Attachments"
 
-    Private Sub RefreshAttachments(ByVal setNeedImportTrue As Boolean)
+    Private Sub RefreshAttachments(Optional ByVal setNeedImportTrue As Boolean = False)
         If Not CurrentEmail Is Nothing AndAlso Not CurrentEmail.Email Is Nothing Then
             Dim attachmentList As GartaNiaObjectList(Of AttachmentDataSourceObject) = CurrentAttachmentDataSourceList
             ProcessAttachments(attachmentList, setNeedImportTrue)
@@ -457,7 +457,7 @@ Partial Public Class ImportEMail
 
                 ' A new GUID subfolder on every call keeps two attachments with the same file
                 ' name, or a copy still open in a viewer, from sharing a path.
-                Dim guidText As String = Guid.NewGuid.ToString
+                Dim guidText As String = System.Guid.NewGuid.ToString
                 Dim tempDir As String = System.IO.Path.Combine(userHomeDir + "\GartaNia\Read Only", guidText)
                 GartaNia.Functions.File.CheckExistsOrCreateFolder(tempDir)
                 tempPath = System.IO.Path.Combine(tempDir, outlookDocumentAttachment.Attachment.OutlookAttachment.FileName)

@@ -390,7 +390,7 @@ Partial Public Class ImportEMail
   ''' The column's ColorTable is set just before each cell paints, so editable location cells use
   ''' the Office2007 colours and locked ones orange.
   ''' </summary>
-  Private Sub SaveAttachmentLocationColumn_BeforeCellPaint(sender As Object, e As BeforeCellPaintEventArgs)
+  Private Sub SaveAttachmentLocationColumn_BeforeCellPaint(sender As Object, e As BeforeCellPaintEventArgs) Handles SaveAttachmentLocationColumn.BeforeCellPaint
     If AttachmentsDataGrid.Rows(e.RowIndex).Cells(e.ColumnIndex).ReadOnly = False Then
       SaveAttachmentLocationColumn.ColorTable = eButtonColor.Office2007WithBackground
     Else

@@ -28,7 +28,7 @@ Partial Public Class ImportEMail
                 Dim isAttachTitle As Boolean = TypeOf (sender) Is DataGridViewX _
                     AndAlso sender Is AttachmentsDataGrid AndAlso e.ColumnIndex = DocumentNameColumn.Index
                 If isEmailTitle OrElse isAttachTitle Then
-                    Dim s As String = Convert.ToString(cell.Value)
+                    Dim s As String = System.Convert.ToString(cell.Value)
                     Dim ns As String = s.Trim()
                     ' Assigning the trimmed text raises CellValueChanged again for the same cell.
                     ' The nested call finds nothing left to trim, so it does not recurse further,
@@ -47,7 +47,7 @@ Partial Public Class ImportEMail
                                     ' first title edit. After that the object is flagged modified,
                                     ' and later edits only replace the title.
                                     If Not .ObjectIsModified Then
-                                        .Email.FillEmailProperties()
+                                        .Email.FillEmailProperties(String.Empty)
                                         Dim preserveValues As Boolean = True
                                         .GetCustomDataAndDateTaken(.Email, preserveValues, .Document(False).CustomData, .Document(False).DateTaken)
                                         ' The document is marked as having attachments only if
@@ -68,7 +68,7 @@ Partial Public Class ImportEMail
                                 With attDSo
                                     If Not .ObjectIsModified Then
                                         If .OutlookDocumentAttachment IsNot Nothing Then
-                                            .OutlookDocumentAttachment.Attachment.Email.FillEmailProperties()
+                                            .OutlookDocumentAttachment.Attachment.Email.FillEmailProperties(String.Empty)
                                             Dim preserveValues As Boolean = True
                                             .OutlookDocumentAttachment.GetCustomDataAndDateTaken(.OutlookDocumentAttachment.Attachment.Email,
                                                                                                 preserveValues,

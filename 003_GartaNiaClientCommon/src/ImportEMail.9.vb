@@ -392,7 +392,7 @@ Partial Public Class ImportEMail
                                                                            Security.AccessControl.PropagationFlags.None,
                                                                            Security.AccessControl.AccessControlType.Allow)
 
-                Dim dInfo As New IO.DirectoryInfo(oCurrentUser.RealHomeDirectory)
+                Dim dInfo As New System.IO.DirectoryInfo(oCurrentUser.RealHomeDirectory)
                 Dim dSecurity As Security.AccessControl.DirectorySecurity = dInfo.GetAccessControl()
                 dSecurity.AddAccessRule(objFsar)
                 dInfo.SetAccessControl(dSecurity)

@@ -336,7 +336,7 @@ Public Class ImportOfficeDocument
             Me.Save_Button.Enabled = saveButtonsEnabled
             Me.SaveAndClose_Button.Enabled = saveButtonsEnabled
         Catch ex As Exception
-            Log.LogException.LogFromOutlook(MyApplication.Provider, ex.ToString)
+            Fundamentals.Model.Log.LogException.LogFromOutlook(MyApplication.Provider, ex.ToString)
         End Try
     End Sub
 
@@ -406,7 +406,7 @@ Public Class ImportOfficeDocument
                 End If
             End With
         Catch ex As Exception
-            Log.LogException.LogFromOutlook(MyApplication.Provider, ex.ToString)
+            Fundamentals.Model.Log.LogException.LogFromOutlook(MyApplication.Provider, ex.ToString)
             SearchedProjectsNode.Nodes.Clear()
             ' Only errors whose text contains "severe" get a message. Other errors are just
             ' logged and the search results are cleared.
@@ -437,7 +437,7 @@ Public Class ImportOfficeDocument
                 FileLocationTreeView.SearchByContact(ContactSearchUserControl.Text.Trim(), warningMessage)
             End With
         Catch ex As Exception
-            Log.LogException.LogFromOutlook(MyApplication.Provider, ex.ToString)
+            Fundamentals.Model.Log.LogException.LogFromOutlook(MyApplication.Provider, ex.ToString)
             SearchedProjectsNode.Nodes.Clear()
             If ex.ToString.ToLower.Contains("severe") Then
                 MsgBox(GetLabel("@General_ServerBusy"), MsgBoxStyle.Information, GetLabel("@general_gartania"))
@@ -465,7 +465,7 @@ Public Class ImportOfficeDocument
                 FileLocationTreeView.SearchByContact(ContactSearchUserControl.Text.Trim(), warningMessage)
             End With
         Catch ex As Exception
-            Log.LogException.LogFromOutlook(MyApplication.Provider, ex.ToString)
+            Fundamentals.Model.Log.LogException.LogFromOutlook(MyApplication.Provider, ex.ToString)
             SearchedProjectsNode.Nodes.Clear()
             If ex.ToString.ToLower.Contains("severe") Then
                 MsgBox(GetLabel("@General_ServerBusy"), MsgBoxStyle.Information, GetLabel("@general_gartania"))
@@ -497,7 +497,7 @@ Public Class ImportOfficeDocument
                 End If
             End With
         Catch ex As Exception
-            Log.LogException.LogFromOutlook(MyApplication.Provider, ex.ToString)
+            Fundamentals.Model.Log.LogException.LogFromOutlook(MyApplication.Provider, ex.ToString)
             SearchedProjectsNode.Nodes.Clear()
             ' Title and number searches show the full exception text to the user.
             MsgBox(ex.ToString, MsgBoxStyle.Critical, GetLabel("@general_gartania"))
@@ -524,7 +524,7 @@ Public Class ImportOfficeDocument
                 FileLocationTreeView.SearchByNumber(TitleNumberSearchUserControl.Text.Trim(), warningMessage)
             End With
         Catch ex As Exception
-            Log.LogException.LogFromOutlook(MyApplication.Provider, ex.ToString)
+            Fundamentals.Model.Log.LogException.LogFromOutlook(MyApplication.Provider, ex.ToString)
             SearchedProjectsNode.Nodes.Clear()
             MsgBox(ex.ToString, MsgBoxStyle.Critical, GetLabel("@general_gartania"))
         Finally
@@ -550,7 +550,7 @@ Public Class ImportOfficeDocument
                 FileLocationTreeView.SearchByFreeText(TitleNumberSearchUserControl.Text.Trim(), warningMessage)
             End With
         Catch ex As Exception
-            Log.LogException.LogFromOutlook(MyApplication.Provider, ex.ToString)
+            Fundamentals.Model.Log.LogException.LogFromOutlook(MyApplication.Provider, ex.ToString)
             SearchedProjectsNode.Nodes.Clear()
             MsgBox(ex.ToString, MsgBoxStyle.Critical, GetLabel("@general_gartania"))
         Finally
@@ -717,7 +717,7 @@ Public Class ImportOfficeDocument
             Me.FileLocationTreeView.RefreshWholeTree()
 
         Catch ex As Exception
-            Log.LogException.LogFromOutlook(MyApplication.Provider, ex.ToString)
+            Fundamentals.Model.Log.LogException.LogFromOutlook(MyApplication.Provider, ex.ToString)
             If ex.ToString.ToLower.Contains("severe") Then
                 MsgBox(GetLabel("@General_ServerBusy"), MsgBoxStyle.Information, GetLabel("@general_gartania"))
             End If
@@ -1107,9 +1107,9 @@ Public Class ImportOfficeDocument
 
 #Region " HotKeys "
     Public Sub SetHotKeys() Implements IHotKeysDefinable.SetHotKeys
-        Forms.HotKeysManager.SetShortCut(Me.NewFileBarButton, HotKeys.HotKey.HotKeyAction.NewFile)
-        Forms.HotKeysManager.SetShortCut(Me.NewFileFolderButton, HotKeys.HotKey.HotKeyAction.NewFileFolder)
-        Forms.HotKeysManager.SetShortCut(Me.PropertiesBarButton, HotKeys.HotKey.HotKeyAction.Edit)
+        Client.UserInterface.Forms.HotKeysManager.SetShortCut(Me.NewFileBarButton, HotKeys.HotKey.HotKeyAction.NewFile)
+        Client.UserInterface.Forms.HotKeysManager.SetShortCut(Me.NewFileFolderButton, HotKeys.HotKey.HotKeyAction.NewFileFolder)
+        Client.UserInterface.Forms.HotKeysManager.SetShortCut(Me.PropertiesBarButton, HotKeys.HotKey.HotKeyAction.Edit)
     End Sub
 #End Region
 
@@ -1175,7 +1175,7 @@ Public Class ImportOfficeDocument
                         SourcePath = convertedPdfPath
                     Else
                         progress.EndIfProgressRunning()
-                        Log.LogException.LogFromOutlook(MyApplication.Provider, ExceptionText)
+                        Fundamentals.Model.Log.LogException.LogFromOutlook(MyApplication.Provider, ExceptionText)
                         MsgBox(GartaNia.Client.Label.GetLabel("@General_ConversionFailed"))
                     End If
 
@@ -1280,7 +1280,7 @@ Public Class ImportOfficeDocument
             ' Progress is ended before each message box so the box is not shown under the
             ' progress display. The Finally ends it again for every path.
             progress.EndIfProgressRunning()
-            Log.LogException.LogFromOutlook(MyApplication.Provider, ex.ToString)
+            Fundamentals.Model.Log.LogException.LogFromOutlook(MyApplication.Provider, ex.ToString)
             MsgBox(ex.ToString)
         Finally
             System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Arrow
@@ -1321,7 +1321,7 @@ Public Class ImportOfficeDocument
             uPref.UserId = MyBase.Provider.UserId
             uPref.Save()
         Catch ex As Exception
-            Log.LogException.LogFromWordAddIn(MyBase.Provider, ex.ToString)
+            Fundamentals.Model.Log.LogException.LogFromWordAddIn(MyBase.Provider, ex.ToString)
         End Try
     End Sub
 
@@ -1670,7 +1670,7 @@ Public Class ImportOfficeDocument
                     ' Only a failed delete is written to the log.
                     If Not resultOfDeleting Then
                         Dim msgId As String = "13815402"
-                        Log.LogException.MultipleLog(MyApplication.Provider, msgId, logText, Log.ExceptionType.FileIOException, False, 3)
+                        Fundamentals.Model.Log.LogException.MultipleLog(MyApplication.Provider, msgId, logText, Fundamentals.Model.Log.ExceptionType.FileIOException, False, 3)
                     End If
                 Catch ex As Exception
                     ' no handling
@@ -1678,7 +1678,7 @@ Public Class ImportOfficeDocument
             End If
 
         Catch ex As Exception
-            Log.LogException.LogFromWordAddIn(MyApplication.Provider, ex.ToString)
+            Fundamentals.Model.Log.LogException.LogFromWordAddIn(MyApplication.Provider, ex.ToString)
         End Try
     End Sub
 

@@ -1036,7 +1036,7 @@ Public Class ImportWizardTreeControl
     ''' Single-entry cache. Repeated reads with the same id load once, and a different id replaces
     ''' the cached type.
     ''' </summary>
-    Default Private Overloads Property FileType(ByVal fileTypeId As Integer) As Fundamentals.Model.FileType
+    Default Friend Overloads Property FileType(ByVal fileTypeId As Integer) As Fundamentals.Model.FileType
         Get
             If _FileType Is Nothing OrElse _FileType.FileTypeId <> fileTypeId Then
                 _FileType = Fundamentals.Model.FileType.LoadById(MyApplication.Provider, fileTypeId)

@@ -227,7 +227,7 @@ Public MustInherit Class OutlookDocument
             Exit Sub
         End If
         If Settings.GetBooleanSettingValueFromDropDown(Setting.SettingEnum.AutoCopySelectedPartsForEmailMessages) Then
-            Dim parts As GartaNiaObjectList(Of Part.Part) = Part.Part.LoadByEmailList(MyApplication.Provider, email.ToFromAddressString)
+            Dim parts As GartaNiaObjectList(Of Fundamentals.Model.Part.Part) = Fundamentals.Model.Part.Part.LoadByEmailList(MyApplication.Provider, email.ToFromAddressString)
             If Not parts Is Nothing Then
                 document.Parts.AddRange(parts)
             End If

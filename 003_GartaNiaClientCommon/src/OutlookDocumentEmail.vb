@@ -1596,7 +1596,7 @@ Public Class OutlookDocumentEmail
 #End Region
 
     Public Sub UpdateDocumentData()
-        UpdateDocument([Document], Email)
+        UpdateDocument([Document], Email, False)
     End Sub
 
     ''' <summary>

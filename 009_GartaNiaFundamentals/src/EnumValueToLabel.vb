@@ -1959,15 +1959,15 @@ Public Class EnumValueToLabel
     ''' </summary>
     Public Shared Function EnumValueToString(ByVal responseType As Enums.DocumentFlowResponseType) As String
         Select Case responseType
-            Case DocumentFlowResponseType.NotSet
+            Case Global.GartaNia.Fundamentals.Enums.DocumentFlowResponseType.NotSet
                 Return Label.GetLabel("@general_notsetvalue")
-            Case DocumentFlowResponseType.PositiveNotStopWorkflow
+            Case Global.GartaNia.Fundamentals.Enums.DocumentFlowResponseType.PositiveNotStopWorkflow
                 Return Label.GetLabel("@General_Positive")
-            Case DocumentFlowResponseType.PositiveStopWorkflow
+            Case Global.GartaNia.Fundamentals.Enums.DocumentFlowResponseType.PositiveStopWorkflow
                 Return Label.GetLabel("@Workflow_PositiveAndStopWorkflow")
-            Case DocumentFlowResponseType.NegativeNotStopWorkflow
+            Case Global.GartaNia.Fundamentals.Enums.DocumentFlowResponseType.NegativeNotStopWorkflow
                 Return Label.GetLabel("@General_Negative")
-            Case DocumentFlowResponseType.NegativeStopWorkflow
+            Case Global.GartaNia.Fundamentals.Enums.DocumentFlowResponseType.NegativeStopWorkflow
                 Return Label.GetLabel("@Workflow_NegativeAndStopWorkflow")
         End Select
     End Function

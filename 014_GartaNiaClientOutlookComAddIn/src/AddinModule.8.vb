@@ -165,7 +165,7 @@ Partial Public Class AddinModule
                 licenseWord.SetLicense("Aspose.Total.lic")
 
                 Dim homeDirectories = New GartaNiaObjectList(Of String)
-                Dim documentExists As Boolean = Directory.Exists(loadedDocument.HomeDirectoryPath)
+                Dim documentExists As Boolean = Directory.Exists(loadedDocument.HomeDirectoryPath(GartaNia.Fundamentals.Model.Document.PathType.CheckOut))
 
                 Dim homeDirectoriesValidate As Boolean = MyApplication.CheckHomeDirectory(homeDirectories)
 
@@ -260,7 +260,7 @@ Partial Public Class AddinModule
                 ' tested.
                 InteropInstance.SaveWordDocument(documentId)
                 Dim homeDirectories = New GartaNiaObjectList(Of String)
-                Dim documentExists As Boolean = Directory.Exists(loadedDocument.HomeDirectoryPath)
+                Dim documentExists As Boolean = Directory.Exists(loadedDocument.HomeDirectoryPath(GartaNia.Fundamentals.Model.Document.PathType.CheckOut))
 
                 Dim homeDirectoriesValidate As Boolean = MyApplication.CheckHomeDirectory(homeDirectories)
 
@@ -273,7 +273,7 @@ Partial Public Class AddinModule
                     ' document open.
                     AddHandler pdfUaForm.NeedToSaveDraft, AddressOf OnNeedSaveDraft
 
-                    Dim customDocumentPath As String = InteropInstance.GetPathForDocument("http://itsahack", WordApp.ActiveDocument.Name, WordApp.ActiveDocument, WordApp)
+                    Dim customDocumentPath As String = InteropInstance.GetPathForDocument("http://itsahack", WordApp.ActiveDocument.Name, WordApp.ActiveDocument, WordApp, False, loadedDocument.Id)
                     pdfUaForm.OverrideDocumentPath = customDocumentPath
 
                     pdfUaForm.ShowDialog()
@@ -284,7 +284,7 @@ Partial Public Class AddinModule
 
             End If
         Catch ex As Exception
-            Log.LogException.LogFromOutlook(MyApplication.Provider, ex)
+            GartaNia.Fundamentals.Model.Log.LogException.LogFromOutlook(MyApplication.Provider, ex)
         End Try
 
     End Sub
@@ -345,7 +345,7 @@ Partial Public Class AddinModule
         NeedRefreshMruCashe = True
         Try
             Dim mode As DocumentFinishEditingMode = DocumentFinishEditingMode.PublishAndSign
-            Dim firstType = SigningEnums.SigningType.Unknown
+            Dim firstType = SigningEnums.SigningType.NotDefined
             ' The clicked button is identified by its caption, so these buttons must keep
             ' distinct captions. Only the generic publish-and-sign button goes through the
             ' first allowed signing type.
@@ -356,9 +356,9 @@ Partial Public Class AddinModule
                 ' Swapping sender makes the caption checks below pick the matching mode. Any
                 ' other signing type keeps PublishAndSign.
                 Select Case firstType
-                    Case SigningEnums.SigningType.NemID
+                    Case SigningEnums.SigningType.MitID
                         sender = SignWithNemIDAdxRibbonButton
-                    Case SigningEnums.SigningType.SwedishBankID
+                    Case SigningEnums.SigningType.BankId
                         sender = SignWithBankIDAdxRibbonButton
                 End Select
 
@@ -407,7 +407,7 @@ Partial Public Class AddinModule
             WriteOperationLog("Generating .dno link failed with exception: " & ex.ToString)
             Try
                 ' A failure while logging is swallowed so the method still returns.
-                Log.LogException.LogFromWordAddIn(Engine.Provider, ex.ToString, True)
+                GartaNia.Fundamentals.Model.Log.LogException.LogFromWordAddIn(Engine.Provider, ex.ToString, True)
             Catch
             End Try
         End Try

@@ -172,11 +172,11 @@ Partial Public Class AddinModule
                 If PublishAndSignAdxRibbonMenu.Visible Then
                     For Each signType As SigningType In AllowedSigningTypes
                         Select Case signType
-                            Case SigningType.NoType
+                            Case SigningType.Electronic
                                 ' Sub-buttons are only ever set to visible here and never hidden.
                                 ' Types not in the list keep whatever visibility they had before.
                                 SignElectronicallyAdxRibbonButton.Visible = True
-                            Case SigningType.NemId
+                            Case SigningType.MitID
                                 SignWithNemIDAdxRibbonButton.Visible = True
                             Case SigningType.BankId
                                 SignWithBankIDAdxRibbonButton.Visible = True

@@ -161,7 +161,7 @@ Public Class EmailInformationForm
         Catch ex As Exception
             Me.AddinModule.WriteOperationLog("Loading destination file failed with exception: " & ex.ToString)
             Try
-                Log.LogException.LogFromOutlook(Engine.Provider, ex.ToString, True)
+                GartaNia.Fundamentals.Model.Log.LogException.LogFromOutlook(Engine.Provider, ex.ToString, True)
             Catch
             End Try
         End Try
@@ -282,7 +282,7 @@ Public Class EmailInformationForm
         Catch ex As Exception
             Me.AddinModule.WriteOperationLog("Generating .dno link failed with exception: " & ex.ToString)
             Try
-                Log.LogException.LogFromOutlook(Engine.Provider, ex.ToString, True)
+                GartaNia.Fundamentals.Model.Log.LogException.LogFromOutlook(Engine.Provider, ex.ToString, True)
             Catch
             End Try
         End Try
@@ -303,7 +303,7 @@ Public Class EmailInformationForm
         Catch ex As Exception
             Me.AddinModule.WriteOperationLog("Loading destination file folder failed with exception: " & ex.ToString)
             Try
-                Log.LogException.LogFromOutlook(Engine.Provider, ex.ToString, True)
+                GartaNia.Fundamentals.Model.Log.LogException.LogFromOutlook(Engine.Provider, ex.ToString, True)
             Catch
             End Try
         End Try
@@ -325,7 +325,7 @@ Public Class EmailInformationForm
         Catch ex As Exception
             Me.AddinModule.WriteOperationLog("Loading destination document failed with exception: " & ex.ToString)
             Try
-                Log.LogException.LogFromOutlook(Engine.Provider, ex.ToString, True)
+                GartaNia.Fundamentals.Model.Log.LogException.LogFromOutlook(Engine.Provider, ex.ToString, True)
             Catch
             End Try
         End Try

@@ -143,7 +143,7 @@ Public Class PhraseLibraryADXOlForm
 
 
     ' Any creation type other than CreateNewPhrase is passed on as a version upload.
-    If creationType = PhraseLibraryPane.CreationTypes.CreateNewPhrase Then
+    If creationType = PhraseLibraryPane.CreationTypes.NewPhrase Then
       PhraseLibraryPane1.CreateNewDocument(tempDocumentPath)
     Else
       PhraseLibraryPane1.UploadNewVersion(tempDocumentPath, creationType)

@@ -103,11 +103,11 @@ Partial Public Class Engine
 #End Region
 
     Public Sub CheckCache()
-        Dim offlineLogs As GartaNiaDictionary(Of NodeType, Log.ModificationLog) = ModificationLog.LoadAll(OfflineProvider)
+        Dim offlineLogs As GartaNiaDictionary(Of NodeType, GartaNia.Fundamentals.Model.Log.ModificationLog) = ModificationLog.LoadAll(OfflineProvider)
         ' Count is used as a Boolean, so any non-zero count is True. An empty or missing
         ' offline log skips the whole check.
         If offlineLogs Is Nothing = False AndAlso offlineLogs.Count Then
-            Dim onlineLogs As GartaNiaDictionary(Of NodeType, Log.ModificationLog) = ModificationLog.LoadAll(MyApplication.Provider)
+            Dim onlineLogs As GartaNiaDictionary(Of NodeType, GartaNia.Fundamentals.Model.Log.ModificationLog) = ModificationLog.LoadAll(MyApplication.Provider)
             If onlineLogs Is Nothing = False AndAlso onlineLogs.Count Then
                 Dim modification As Double
                 For Each key As NodeType In offlineLogs.Keys
@@ -447,7 +447,7 @@ Public Class InitializeAddIn
         ' all succeed. A failure updates the button tooltip and retries.
         Do
             Try
-                Integration.AutomaticFileCreation.LoadAll(_Provider.Clone)
+                GartaNia.Fundamentals.Model.Integration.AutomaticFileCreation.LoadAll(_Provider.Clone)
                 Logout()
 
                 _Engine.EnableCompleteSave()

@@ -414,7 +414,7 @@ Partial Public Class Engine
                 exceptionMessage = exceptionMessage & vbCrLf + Me.DebugGetString()
             End If
 
-            Log.LogException.LogFromOutlook(Provider, exceptionMessage, isTryCatched)
+            GartaNia.Fundamentals.Model.Log.LogException.LogFromOutlook(Provider, exceptionMessage, isTryCatched)
 
         Catch ex As Exception
             'ignore

@@ -222,7 +222,7 @@ Partial Public Class Engine
         ' Labels load after the language check. The client label set then becomes the shared
         ' Fundamentals label source.
         Label.LoadLabels(CachePath)
-        GartaNia.Fundamentals.Label.Label = GartaNia.Client.OutlookComAddIn.Label.LabelClient
+        GartaNia.Fundamentals.Label.Label = GartaNia.Client.Label.LabelClient
 
 
         ' StepOfTry records how far the method got and is written to the log on failure. 10-30

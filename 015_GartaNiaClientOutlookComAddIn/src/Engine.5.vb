@@ -156,9 +156,9 @@ Partial Public Class Engine
                 Case 0
                     message = String.Empty
                 Case 1
-                    message = Language.Label.GetLabel("@Outlook_ItemsWillNotBeArchived", subject)
+                    message = GartaNia.Fundamentals.Label.GetLabel("@Outlook_ItemsWillNotBeArchived", subject)
                 Case Else
-                    message = Language.Label.GetLabel("@Outlook_ItemTypesNotSupported", _
+                    message = GartaNia.Fundamentals.Label.GetLabel("@Outlook_ItemTypesNotSupported", _
                                                       subject, (invalidCounter - 1).ToString())
             End Select
 
@@ -195,7 +195,7 @@ Partial Public Class Engine
         End If
 
         If Not silentMode Then
-            GartaNia.Client.Common.MyApplication.MsgBox_OldStyle(Language.Label.GetLabel("@General_OutlookAddInNotCompatible"), MsgBoxStyle.Exclamation, Nothing)
+            GartaNia.Client.Common.MyApplication.MsgBox_OldStyle(GartaNia.Fundamentals.Label.GetLabel("@General_OutlookAddInNotCompatible"), MsgBoxStyle.Exclamation, Nothing)
         End If
 
         Return False
@@ -218,7 +218,7 @@ Partial Public Class Engine
         End If
 
         If Not ServerCheckOK Then
-            GartaNia.Client.Common.MyApplication.MsgBox_OldStyle(Language.Label.GetLabel("@General_OutlookAddInNotCompatible"), MsgBoxStyle.Exclamation, Nothing)
+            GartaNia.Client.Common.MyApplication.MsgBox_OldStyle(GartaNia.Fundamentals.Label.GetLabel("@General_OutlookAddInNotCompatible"), MsgBoxStyle.Exclamation, Nothing)
             Return False
         End If
 

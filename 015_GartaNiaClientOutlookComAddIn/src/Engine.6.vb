@@ -257,10 +257,10 @@ Partial Public Class Engine
 
         ForceConnection = True
 
-        ' The wizard and the display run on separate STA threads so the click handler returns at
+        ' The connection and the display run on separate STA threads so the click handler returns at
         ' once. Windows Forms and COM calls on those threads need a single-threaded apartment.
         Dim t1 As New Thread(New ThreadStart(Sub()
-                                               StartWizardEv()
+                                               AuthenticationAsync(False)
                                              End Sub))
         t1.SetApartmentState(ApartmentState.STA)
         t1.Start()

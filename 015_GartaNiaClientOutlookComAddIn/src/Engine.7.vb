@@ -238,10 +238,10 @@ Partial Public Class Engine
             Exit Sub
         End If
 
-        Dim checkOutFolder As String = GartaniaDocument.HomeDirectoryPath(GartaNia.Fundamentals.Model.Document.PathType.CheckOutPath, Nothing)
+        Dim checkOutFolder As String = GartaniaDocument.HomeDirectoryPath(GartaNia.Fundamentals.Model.Document.PathType.CheckOut, Nothing)
         ' The name is built for the latest version, which after the check above is the version
         ' that is open.
-        Dim checkoutFileName As String = GartaniaDocument.FileName(GartaNia.Fundamentals.Model.Document.PathType.CheckOutPath, GartaniaDocument.LatestVersion.Version, MyApplication.License, "", "", False, False, 50)
+        Dim checkoutFileName As String = GartaniaDocument.FileName(GartaNia.Fundamentals.Model.Document.PathType.CheckOut, GartaniaDocument.LatestVersion.Version, MyApplication.License, "", "", False, False, 50)
         GartaniaDocument.CheckOutPath = IO.Path.Combine(checkOutFolder, checkoutFileName)
         ' Path and user are set only in memory here. They are persisted at SaveCheckOutInfo,
         ' once the OneDrive decision is final.

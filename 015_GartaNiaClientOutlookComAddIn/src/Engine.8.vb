@@ -35,7 +35,7 @@ Partial Public Class Engine
         Try
             ' Custom format with a literal T and Z, in UTC with millisecond precision, so each
             ' touch gives a new value.
-            Dim touchStr = DateTime.UtcNow.ToString("yyyy-MM-ddTHH:mm:ss.fffZ")
+            Dim touchStr = System.DateTime.UtcNow.ToString("yyyy-MM-ddTHH:mm:ss.fffZ")
             Dim vars As Object = presentation.CustomDocumentProperties
             Dim varsType As System.Type = vars.GetType()
             Try
@@ -56,7 +56,7 @@ Partial Public Class Engine
 
     Private Sub TouchWordDocument(wordDoc As Word.Document)
         Try
-            Dim touchStr = DateTime.UtcNow.ToString("yyyy-MM-ddTHH:mm:ss.fffZ")
+            Dim touchStr = System.DateTime.UtcNow.ToString("yyyy-MM-ddTHH:mm:ss.fffZ")
             Try
                 wordDoc.Variables.Item("GartaNiaSyncTouch").Value = touchStr
             Catch

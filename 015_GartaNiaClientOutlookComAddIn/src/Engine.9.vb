@@ -38,10 +38,10 @@ Partial Public Class Engine
     ''' </summary>
     Private Sub ContinueDocumentEditingWithCorrectPath(ByVal documentId As Integer, ByVal previousVersionCheckedOutPath As String, checkOutPathConvResult As CheckOutPathConverter.CheckOutPathConversionResult)
         Dim currentDoc As GartaNia.Fundamentals.Model.Document = GartaNia.Fundamentals.Model.Document.LoadById(Provider(), documentId, False, False, False, False, False, False, False)
-        Dim currentDocumentDirectoryPath As String = currentDoc.HomeDirectoryPath()
+        Dim currentDocumentDirectoryPath As String = currentDoc.HomeDirectoryPath(GartaNia.Fundamentals.Model.Document.PathType.CheckOut)
         ' The name is built from the latest version, so the saved copy carries the current version
         ' number.
-        Dim fileName As String = currentDoc.FileName(, currentDoc.LatestVersion.Version, License, , , False, False)
+        Dim fileName As String = currentDoc.FileName(GartaNia.Fundamentals.Model.Document.PathType.CheckOut, currentDoc.LatestVersion.Version, License, , , False, False)
         Dim newTempFullFileName As String = System.IO.Path.Combine(currentDocumentDirectoryPath, fileName)
         ' If the converted OneDrive copy exists, the new file goes into that folder instead of the
         ' home directory. The file name stays the same.
@@ -177,11 +177,11 @@ Partial Public Class Engine
         ' with value 2 is stored as "2|SilentCheckin".
         Dim mruCacheValue As String = CInt(finishEditingMode).ToString() & "|" & mostRecentlyUsedItemPrefix
         MostRecentlyUsedBaseItem.LogUsage(
-            MyApplication.Provider(), MostRecentlyUsedId.Documents, documentId, mruCacheValue)
+            MyApplication.Provider(), MostRecentlyUsedId.Document, documentId, mruCacheValue)
         ' The file entry is logged without a cache value. Only the document entry carries the
         ' check-in mode.
         MostRecentlyUsedBaseItem.LogUsage(
-            MyApplication.Provider(), MostRecentlyUsedId.Files, fileId)
+            MyApplication.Provider(), MostRecentlyUsedId.File, fileId)
     End Sub
 
     Public Sub SaveAndSendAdxRibbonButton_OnClick(sender As Object, control As AddinExpress.MSO.IRibbonControl, pressed As Boolean)

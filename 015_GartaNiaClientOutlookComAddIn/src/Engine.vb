@@ -98,7 +98,7 @@ Partial Public Class Engine
 
 #Region " Provider "
 
-    Private Shared _Provider As WebService.Provider
+    Private Shared _Provider As GartaNia.Fundamentals.Model.Providers.WebService.Provider
 
 
 #End Region
@@ -185,7 +185,7 @@ Partial Public Class Engine
     Private Shared TrackWriteDisabledUntil As DateTime = DateTime.MinValue
     Private Shared ReadOnly TrackWriteLock As Object = New Object()
     Public Shared ConnectionCheckInProgress As Boolean = False
-    Private Shared _CheckResult As WebService.Provider.CheckWebServerResult = WebService.Provider.CheckWebServerResult.Success
+    Private Shared _CheckResult As GartaNia.Fundamentals.Model.Providers.WebService.Provider.CheckWebServerResult = GartaNia.Fundamentals.Model.Providers.WebService.Provider.CheckWebServerResult.Success
     Private Shared _HideProviderException As Boolean = False
     Private Shared _UserHasClientAccess As Boolean = True
 
@@ -396,11 +396,11 @@ Partial Public Class Engine
                                         mail.Attachments.Add(GetSendPath(doc, showType), Reflection.Missing.Value, Reflection.Missing.Value, doc.Title & doc.Extension)
                                         ' Sending is logged only after Outlook has accepted the
                                         ' attachment, so a failed Add leaves no log entry.
-                                        Log.LogEntry.Log(MyApplication.Provider, doc.Id, GartaNia.Fundamentals.Enums.TableId.Documents, MyApplication.Provider.UserId, Log.LogEntry.ActionType.SendAsAttachment, "", Log.LogEntry.GetActiveVersionAsEntryData(doc), 0)
+                                        GartaNia.Fundamentals.Model.Log.LogEntry.Log(MyApplication.Provider, doc.Id, GartaNia.Fundamentals.Enums.TableId.Documents, MyApplication.Provider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.SendAsAttachment, "", GartaNia.Fundamentals.Model.Log.LogEntry.GetActiveVersionAsEntryData(doc), 0)
                                     End If
                                     If TypeOf genericItem Is Outlook.AppointmentItem Then
                                         appointment.Attachments.Add(GetSendPath(doc, showType), Reflection.Missing.Value, Reflection.Missing.Value, doc.Title & doc.Extension)
-                                        Log.LogEntry.Log(MyApplication.Provider, doc.Id, GartaNia.Fundamentals.Enums.TableId.Documents, MyApplication.Provider.UserId, Log.LogEntry.ActionType.SendAsAttachment, "", Log.LogEntry.GetActiveVersionAsEntryData(doc), 0)
+                                        GartaNia.Fundamentals.Model.Log.LogEntry.Log(MyApplication.Provider, doc.Id, GartaNia.Fundamentals.Enums.TableId.Documents, MyApplication.Provider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.SendAsAttachment, "", GartaNia.Fundamentals.Model.Log.LogEntry.GetActiveVersionAsEntryData(doc), 0)
                                     End If
                                 End If
                             Next
@@ -486,11 +486,11 @@ Partial Public Class Engine
                         If TypeOf genericItem Is Outlook.MailItem Then
                             mail.Attachments.Add(GetSendPath(doc, showTypes(doc.Id)), Reflection.Missing.Value, Reflection.Missing.Value, doc.Title & ".pdf")
                             ' Logged as a PDF send, separately from plain attachments.
-                            Log.LogEntry.Log(MyApplication.Provider, doc.Id, GartaNia.Fundamentals.Enums.TableId.Documents, MyApplication.Provider.UserId, Log.LogEntry.ActionType.SendAsPdfAttachment, "", Log.LogEntry.GetActiveVersionAsEntryData(doc), 0)
+                            GartaNia.Fundamentals.Model.Log.LogEntry.Log(MyApplication.Provider, doc.Id, GartaNia.Fundamentals.Enums.TableId.Documents, MyApplication.Provider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.SendAsPdfAttachment, "", GartaNia.Fundamentals.Model.Log.LogEntry.GetActiveVersionAsEntryData(doc), 0)
                         End If
                         If TypeOf genericItem Is Outlook.AppointmentItem Then
                             appointment.Attachments.Add(GetSendPath(doc, showTypes(doc.Id)), Reflection.Missing.Value, Reflection.Missing.Value, doc.Title & ".pdf")
-                            Log.LogEntry.Log(MyApplication.Provider, doc.Id, GartaNia.Fundamentals.Enums.TableId.Documents, MyApplication.Provider.UserId, Log.LogEntry.ActionType.SendAsPdfAttachment, "", Log.LogEntry.GetActiveVersionAsEntryData(doc), 0)
+                            GartaNia.Fundamentals.Model.Log.LogEntry.Log(MyApplication.Provider, doc.Id, GartaNia.Fundamentals.Enums.TableId.Documents, MyApplication.Provider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.SendAsPdfAttachment, "", GartaNia.Fundamentals.Model.Log.LogEntry.GetActiveVersionAsEntryData(doc), 0)
                         End If
                     End If
                 Next

@@ -333,12 +333,14 @@ Partial Public Class Engine
 
     ''' <summary>
     ''' The end of a connection check (DoWork hands it its result: True when the check found an
-    ''' error). Unless the add-in is shutting down, the ribbon is refreshed so that its buttons leave
-    ''' the "Connecting..." state for the state the check set.
+    ''' error). The connection counts as established when the check found no error and a provider
+    ''' is set (commands waiting for it go on). Unless the add-in is shutting down, the ribbon is
+    ''' refreshed so that its buttons leave the "Connecting..." state for the state the check set.
     ''' </summary>
     Private Sub ConnectionCheckBackgroundWorker_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs)
         Dim resultError As Boolean = e.Error IsNot Nothing OrElse (TypeOf e.Result Is Boolean AndAlso CBool(e.Result))
         Track("ConnectionCheckBackgroundWorker_RunWorkerCompleted. ResultError = " & resultError.ToString())
+        ConnectionEstablished = Not resultError AndAlso Provider IsNot Nothing
         If Check_AddinModule_InAddinBeginShutdown("ConnectionCheckBackgroundWorker_RunWorkerCompleted") Then
             Return
         End If

@@ -479,7 +479,7 @@ Public Class SimpleOutlookMail
 
            Catch ex As Exception
 
-               Log.LogException.LogFromOutlook(Engine.Provider, ex.ToString, True)
+               GartaNia.Fundamentals.Model.Log.LogException.LogFromOutlook(Engine.Provider, ex.ToString, True)
 
                ' COM errors are logged and give "". Any other exception is logged and rethrown
                ' after the Finally releases the objects.

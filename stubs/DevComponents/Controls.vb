@@ -24,6 +24,8 @@ Namespace DevComponents.DotNetBar
 
         ''' <summary>The colour of the text (Color.Empty keeps the ForeColor).</summary>
         Public Property TextColor As Color
+        ''' <summary>The image shown while the button is disabled; Nothing for a grey copy of Image.</summary>
+        Public Property DisabledImage As Image
             Get
                 Return ForeColor
             End Get
@@ -309,6 +311,10 @@ Namespace DevComponents.DotNetBar
         Public Shared Sub ChangeStyle(newStyle As eStyle, blendColor As Color)
             _style = newStyle
             _tint = blendColor
+        End Sub
+
+        Public Shared Sub ChangeStyle(newStyle As eStyle)
+            ChangeStyle(newStyle, Color.Empty)
         End Sub
     End Class
 

@@ -187,13 +187,47 @@ Namespace DevComponents.DotNetBar.Controls
         Public Property PaintEnhancedSelection As Boolean = True
     End Class
 
-    ''' <summary>A grid column of buttons.</summary>
+    ''' <summary>A grid column of buttons. BeforeCellPaint is raised before each of its cells paints.</summary>
     Public Class DataGridViewButtonXColumn
         Inherits DataGridViewButtonColumn
+
+        Public Event BeforeCellPaint As EventHandler(Of BeforeCellPaintEventArgs)
+
+        Public Sub New()
+            CellTemplate = New DataGridViewButtonXCell()
+        End Sub
 
         Public Property ColorTable As eButtonColor
         Public Property Image As Image
         Public Property Style As eDotNetBarStyle
+
+        Friend Sub OnBeforeCellPaint(e As BeforeCellPaintEventArgs)
+            RaiseEvent BeforeCellPaint(Me, e)
+        End Sub
+    End Class
+
+    ''' <summary>A cell of a DataGridViewButtonXColumn: tells its column before it paints.</summary>
+    Public Class DataGridViewButtonXCell
+        Inherits DataGridViewButtonCell
+
+        Protected Overrides Sub Paint(graphics As Graphics, clipBounds As Rectangle, cellBounds As Rectangle, rowIndex As Integer, elementState As DataGridViewElementStates, value As Object, formattedValue As Object, errorText As String, cellStyle As DataGridViewCellStyle, advancedBorderStyle As DataGridViewAdvancedBorderStyle, paintParts As DataGridViewPaintParts)
+            Dim column As DataGridViewButtonXColumn = TryCast(OwningColumn, DataGridViewButtonXColumn)
+            If column IsNot Nothing Then column.OnBeforeCellPaint(New BeforeCellPaintEventArgs(rowIndex, ColumnIndex))
+            MyBase.Paint(graphics, clipBounds, cellBounds, rowIndex, elementState, value, formattedValue, errorText, cellStyle, advancedBorderStyle, paintParts)
+        End Sub
+    End Class
+
+    ''' <summary>The row and column of the cell about to paint.</summary>
+    Public Class BeforeCellPaintEventArgs
+        Inherits EventArgs
+
+        Public Sub New(rowIndex As Integer, columnIndex As Integer)
+            Me.RowIndex = rowIndex
+            Me.ColumnIndex = columnIndex
+        End Sub
+
+        Public ReadOnly Property RowIndex As Integer
+        Public ReadOnly Property ColumnIndex As Integer
     End Class
 
     ''' <summary>A list view.</summary>

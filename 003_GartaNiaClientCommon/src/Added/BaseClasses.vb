@@ -37,6 +37,13 @@ Namespace Global.GartaNia.Client.UserInterface.BaseClasses
     ''' </summary>
     Public Class GartaNiaBaseOfficeForm
         Inherits SimpleFormBase
+
+        ''' <summary>The provider of the running program.</summary>
+        Protected ReadOnly Property Provider As Global.GartaNia.Fundamentals.Model.Provider
+            Get
+                Return Global.GartaNia.Client.Common.MyApplication.Provider
+            End Get
+        End Property
     End Class
 
     ''' <summary>

@@ -93,7 +93,6 @@ Namespace Global.GartaNia.Client.App
         Private Shared _SharedPaused As Boolean
 
         Private ReadOnly _Text As String
-        Private ReadOnly _Owner As System.Windows.Forms.Form
         Private ReadOnly _CenterOnOwner As Boolean
         Private _ProgressForm As ProgressForm
 
@@ -103,9 +102,12 @@ Namespace Global.GartaNia.Client.App
 
         Public Sub New(text As String, owner As System.Windows.Forms.Form, centerOnOwner As Boolean)
             _Text = text
-            _Owner = owner
+            ActiveForm = owner
             _CenterOnOwner = centerOnOwner
         End Sub
+
+        ''' <summary>The form the progress window is shown over; the active form when Nothing.</summary>
+        Public Property ActiveForm As System.Windows.Forms.Form
 
         ''' <summary>The progress window while it is shown; Nothing otherwise.</summary>
         Public ReadOnly Property ProgressForm As ProgressForm
@@ -127,7 +129,7 @@ Namespace Global.GartaNia.Client.App
         Public Sub StartProgress(text As String)
             If _ProgressForm Is Nothing OrElse _ProgressForm.IsDisposed Then
                 _ProgressForm = New ProgressForm()
-                Dim owner As System.Windows.Forms.Form = If(_Owner, System.Windows.Forms.Form.ActiveForm)
+                Dim owner As System.Windows.Forms.Form = If(ActiveForm, System.Windows.Forms.Form.ActiveForm)
                 If owner IsNot Nothing AndAlso _CenterOnOwner AndAlso Not owner.IsDisposed Then
                     _ProgressForm.StartPosition = System.Windows.Forms.FormStartPosition.Manual
                     _ProgressForm.Location = New System.Drawing.Point(owner.Left + (owner.Width - _ProgressForm.Width) \ 2, owner.Top + (owner.Height - _ProgressForm.Height) \ 2)

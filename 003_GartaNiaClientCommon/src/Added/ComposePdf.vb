@@ -234,7 +234,7 @@ Namespace Global.GartaNia.Client.ComposePdf
         End Property
 
         ''' <summary>The document the composed PDF becomes; created (a PDF document of DocumentTypeId) on first use.</summary>
-        Public Property Document As Global.GartaNia.Fundamentals.Model.Document
+        Public Property Document(Optional fillCustomData As Boolean = False) As Global.GartaNia.Fundamentals.Model.Document
             Get
                 If _Document Is Nothing AndAlso Global.GartaNia.Client.Common.MyApplication.Provider IsNot Nothing Then
                     _Document = Global.GartaNia.Fundamentals.Model.Document.Create(Global.GartaNia.Client.Common.MyApplication.Provider)

@@ -195,8 +195,8 @@ Public Class ArchivingAction
                 If Not importEmailResult Is Nothing AndAlso importEmailResult.Count > 0 Then
                     For Each importResultItem As ImportResultItem In importEmailResult
                         Select Case importResultItem.ImportResult
-                            Case ImportResultItem.ImportResultEnum.Success
-                            Case ImportResultItem.ImportResultEnum.Warning, ImportResultItem.ImportResultEnum.Failure
+                            Case OutlookDocument.ImportResult.Success
+                            Case OutlookDocument.ImportResult.Warning, OutlookDocument.ImportResult.Failure
                                 hasErrors = True
                         End Select
                     Next
@@ -264,7 +264,7 @@ Public Class ArchivingAction
                     ' dialog.
                     ArchivingAction.HideArchivingDialog()
 
-                    Dim exceptionError As New Common.Forms.ExceptionMessage(ex)
+                    Dim exceptionError As New Client.Forms.ExceptionMessage(ex)
                     exceptionError.ShowDialog()
                 End Try
             End If
@@ -286,7 +286,7 @@ Public Class ArchivingAction
                 Catch ex As Exception
                     ArchivingAction.HideArchivingDialog()
 
-                    Dim exceptionError As New Common.Forms.ExceptionMessage(ex)
+                    Dim exceptionError As New Client.Forms.ExceptionMessage(ex)
                     exceptionError.ShowDialog()
                 End Try
             End If
@@ -598,7 +598,7 @@ Public Class ArchivingAction
         ' several results it returns empty, so callers show the per-item list instead.
         If importEmailResult IsNot Nothing AndAlso
                 importEmailResult.Count = 1 AndAlso
-                importEmailResult(0).ObjectType = ImportResultItem.ObjectTypeEnum.Email Then
+                importEmailResult(0).ObjectType = ImportResultItem.OutlookObjectType.Email Then
 
             result = importEmailResult(0).ImportResultMessage
         End If
@@ -632,7 +632,7 @@ Public Class ArchivingAction
     End Sub
 
 
-    Public Shared Sub ShowArchivingDialog(ByVal list As GartaNiaObjectList(Of OutlookItem))
+    Public Shared Sub ShowArchivingDialog(Optional ByVal list As GartaNiaObjectList(Of OutlookItem) = Nothing)
         ' Any open dialog is closed first so only one exists at a time.
         ArchivingAction.HideArchivingDialog()
         RunningDlg = New RunningArchivingDlg(list)

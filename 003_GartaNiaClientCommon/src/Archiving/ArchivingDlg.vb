@@ -189,7 +189,7 @@ Public Class ArchivingDlg
             Dim itemProxy As New EmailArchivingItemProxy()
             itemProxy.Status = item.Status
             itemProxy.DocumentEmailImage = item.DocumentEmailImage
-            itemProxy.MailDisplayText = item(False)
+            itemProxy.MailDisplayText = item.MailDisplayText(False)
             itemProxy.ErrorText = item.FullErrorText
 
             reportItems.Add(itemProxy)
@@ -239,7 +239,7 @@ Public Class ArchivingDlg
             For i As Integer = 0 To Me.ArchivingItems.Count - 1
                 Dim aitem As ArchivingItem = Me.ArchivingItems(i)
                 worksheet.Cells(i + 1, 0).PutValue(aitem.StateString)
-                worksheet.Cells(i + 1, 1).PutValue(aitem(False))
+                worksheet.Cells(i + 1, 1).PutValue(aitem.MailDisplayText(False))
                 worksheet.Cells(i + 1, 2).PutValue(aitem.FullErrorText)
             Next
 

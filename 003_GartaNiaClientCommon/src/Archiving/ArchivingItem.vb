@@ -276,7 +276,7 @@ Namespace Archiving
                                 End If
                                 ' Only entries of type Email use the email wording. Every other
                                 ' object type is reported as an attachment.
-                                If importResultItem.ObjectType = ObjectTypes.Email Then
+                                If importResultItem.ObjectType = ImportResultItem.OutlookObjectType.Email Then
                                     str += Label.GetLabel("@General_UnableImportEmailX", {importResultItem.ObjectName, importResultItem.ImportResultMessage})
                                 Else
                                     str += Label.GetLabel("@Outlook_UnableImportAttachment", {importResultItem.ObjectName, importResultItem.ImportResultMessage})

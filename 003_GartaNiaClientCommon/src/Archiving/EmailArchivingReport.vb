@@ -78,7 +78,7 @@ Public Class EmailArchivingReport
         End Get
     End Property
 
-    Protected Overrides ReadOnly Property LogoImage As Image
+    Protected Overrides ReadOnly Property LogoImage As System.Drawing.Image
         Get
             Return My.Resources.GartaNia_32x32
         End Get

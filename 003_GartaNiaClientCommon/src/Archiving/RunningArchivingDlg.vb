@@ -232,7 +232,7 @@ Public Class RunningArchivingDlg
     ''' as the form to return to.
     ''' </summary>
     Public Sub StartRunningArchivingDlg()
-        If Not TypeOf (Form.ActiveForm) Is ProgressForm Then
+        If Not TypeOf (Form.ActiveForm) Is Client.App.ProgressForm Then
             ' Save current active form
             ActiveForm = Form.ActiveForm
         End If

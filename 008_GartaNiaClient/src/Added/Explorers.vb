@@ -1,15 +1,4 @@
 ' The explorers that the main window places, written from their callers in this part.
-Namespace UserInterface.OU
-
-    ''' <summary>
-    ''' The explorer of the organisation tree: lists the children of the selected node.
-    ''' </summary>
-    Public Class OUTreeExplorer
-        Inherits BaseClasses.ExplorerBase
-    End Class
-
-End Namespace
-
 Namespace UI.GartaniaTreeView
 
     ''' <summary>

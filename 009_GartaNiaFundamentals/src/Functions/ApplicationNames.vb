@@ -8,7 +8,7 @@ Namespace Functions
 		''' be appended straight to a caption.
 		''' </summary>
 		Public Shared Function GetFormTitleApplicationName() As String
-		Return " - GartaNia " & DateTime.Now.Year.ToString
+		Return " - GartaNia " & System.DateTime.Now.Year.ToString
 		End Function
 		
 		Public Shared Function GetFormTitleApplicationNameWithCustomerName(provider As Model.Provider) As String

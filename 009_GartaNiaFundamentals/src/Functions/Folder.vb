@@ -59,7 +59,7 @@ Public Class Folder
 
             If Not (allFiles Is Nothing) AndAlso (allFiles.Length > 0) Then
                 For Each fl As FileInfo In allFiles
-                    If fl.CreationTime < DateTime.Now.AddSeconds(-timeInterval) Then
+                    If fl.CreationTime < System.DateTime.Now.AddSeconds(-timeInterval) Then
                         ' The "" argument receives the ByRef error text, which is then discarded.
                         Functions.File.DeleteFile(fl.FullName, "")
                     End If

@@ -1,4 +1,3 @@
-Imports GartaNia.Fundamentals.PseudoTuples
 
 Namespace Model
     ''' <summary>
@@ -6,7 +5,7 @@ Namespace Model
     ''' table by name. Written from its callers (Customer, Version).
     ''' </summary>
     Public Class DisplayNameAndIdTupleList
-        Inherits List(Of PseudoTuple(Of Integer, String, Boolean))
+        Inherits List(Of PseudoTuples.PseudoTuple(Of Integer, String, Boolean))
 
         Public Sub New(ByVal tableId As Enums.TableId)
             MyBase.New()

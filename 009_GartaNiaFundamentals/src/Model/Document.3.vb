@@ -424,7 +424,7 @@ Partial Public Class Document
     ''' is signed or not while checking it in or out.
     ''' </summary>
     ''' ---------------------------------------------------------------------------------------------
-    Public Property CertifiedBySigning(loadIfNotLoaded As Boolean) As SigningEnums.SigningType
+    Public Property CertifiedBySigning(Optional loadIfNotLoaded As Boolean = False) As SigningEnums.SigningType
 
         Get
             ' NotLoaded is returned as is when loading is not requested or there is no active

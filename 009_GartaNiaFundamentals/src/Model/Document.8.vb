@@ -39,7 +39,7 @@ Namespace Model
             ' The comment can only be linked after creation, because the document version it
             ' points to exists only once the check-in has run.
             webComment.ParentId = document.LatestVersion.Id
-            webComment.ParentType = TableId.DocumentVersion
+            webComment.ParentType = Global.GartaNia.Fundamentals.Enums.TableId.DocumentVersion
             webComment.Save(True)
 
             Return document
@@ -299,7 +299,7 @@ Namespace Model
                 documentVersion.MinorVersion = document.LatestVersion.MinorVersion
             End If
             webComment.ParentId = document.LatestVersion.Id
-            webComment.ParentType = TableId.DocumentVersion
+            webComment.ParentType = Global.GartaNia.Fundamentals.Enums.TableId.DocumentVersion
             ' Creation time is stored in UTC.
             webComment.CreatedDate = Date.UtcNow
             webComment.CreatedBy = provider.UserId
@@ -503,7 +503,7 @@ Namespace Model
 
             ' Counts published-element records for this document id in the Document table. Any
             ' match means it is externally published.
-            Return ExternalPublish.ExternalPublishedElement.LoadByRecordId(provider, documentId, TableId.Document, True).Count > 0
+            Return ExternalPublish.ExternalPublishedElement.LoadByRecordId(provider, documentId, Global.GartaNia.Fundamentals.Enums.TableId.Document, True).Count > 0
         End Function
 
         Public Shared Function Copy(ByVal provider As GartaNia.Fundamentals.Model.Provider, ByVal documentId As Integer, ByVal destinationId As Integer, ByVal destinationNodeType As NodeType, ByVal cultureName As String, ByVal withMerge As Boolean, Optional ByVal sourcePath As String = "", Optional ByVal newName As String = "", Optional ByVal setOffline As Boolean = True, Optional ByVal convertToPdf As Boolean = False, Optional ByVal emailGroupType As EmailGroupType = EmailGroupType.Undefined) As Integer

@@ -304,7 +304,7 @@ Namespace Model
                 showProgress(dc(dc.StartIndex))
             End If
 
-            result = result AndAlso Folder.CheckExistsOrCreateFolder(System.IO.Path.GetDirectoryName(destinationPath))
+            result = result AndAlso Global.GartaNia.Fundamentals.Functions.Folder.CheckExistsOrCreateFolder(System.IO.Path.GetDirectoryName(destinationPath))
             Dim lastError As String = Nothing
             ' The destination must be emptied here, because the chunks below are written with
             ' FileMode.Append and would otherwise follow old content. When the folder cannot be
@@ -367,7 +367,7 @@ Namespace Model
                 showProgress(dc(dc.StartIndex))
             End If
 
-            result = result AndAlso Folder.CheckExistsOrCreateFolder(System.IO.Path.GetDirectoryName(destinationPath))
+            result = result AndAlso Global.GartaNia.Fundamentals.Functions.Folder.CheckExistsOrCreateFolder(System.IO.Path.GetDirectoryName(destinationPath))
 
             Dim lastError As String = String.Empty
             Dim maxTryCount As Integer = 0
@@ -466,7 +466,7 @@ Namespace Model
             ' refuses read-only files. A failed delete is ignored and the upload still counts.
             If System.IO.File.Exists(sourcePath) Then
                 Try
-                    System.IO.File.SetAttributes(sourcePath, IO.FileAttributes.Normal)
+                    System.IO.File.SetAttributes(sourcePath, System.IO.FileAttributes.Normal)
                     System.IO.File.Delete(sourcePath)
                 Catch
                 End Try

@@ -650,7 +650,7 @@ Public Class DocumentVersion
       Get
          ' Includes the dot and keeps the case, so "Report.DOCX" gives ".DOCX". It is empty when
          ' Path has no extension.
-         Return IO.Path.GetExtension(Path)
+         Return System.IO.Path.GetExtension(Path)
       End Get
    End Property
 
@@ -851,8 +851,8 @@ Public Class DocumentVersion
 
         Try
             If Not String.IsNullOrEmpty(dataPath) Then
-                If Not IO.Directory.Exists(System.IO.Path.GetDirectoryName(dataPath)) Then
-                    IO.Directory.CreateDirectory(System.IO.Path.GetDirectoryName(dataPath))
+                If Not System.IO.Directory.Exists(System.IO.Path.GetDirectoryName(dataPath)) Then
+                    System.IO.Directory.CreateDirectory(System.IO.Path.GetDirectoryName(dataPath))
                 End If
 
                 ' The old file is deleted before the empty check, so an empty dataString leaves no
@@ -1060,7 +1060,7 @@ Public Class DocumentVersion
          If currentElement.Attributes("createdByName") IsNot Nothing Then
             .CreatedByName = GetString(currentElement, "createdByName")
          End If
-         .CreatedBy = UserInformation.FromXml(provider, currentElement, "createdBy")
+         .CreatedBy = Global.GartaNia.Fundamentals.Model.Users.UserInformation.FromXml(provider, currentElement, "createdBy")
          If currentElement.Attributes("createdByDisplayName") IsNot Nothing Then
             .CreatedBy_DisplayName = GetString(currentElement, "createdByDisplayName")
          End If

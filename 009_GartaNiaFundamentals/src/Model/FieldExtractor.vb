@@ -2802,7 +2802,7 @@ exit_point:
         Private Function GetConversationValue() As String
             Dim returnValue As String
             Dim emptySb = New StringBuilder
-            Dim ConversationItems As GartaNiaObjectList(Of Conversation)
+            Dim ConversationItems As GartaNiaObjectList(Of Model.ConversationV2.Conversation)
             If Me.TableId = TableId.Document Then
                 ConversationItems = Me.Document.ConversationItems
             End If

@@ -307,7 +307,7 @@ Namespace Model
                     ' Only children whose name equals the key provider's class name, ignoring
                     ' case, are read; all other children are skipped.
                     If keyProviderBase.GetType().Name.ToLower = key.Name.ToLower Then
-                        collection.Add(keyProviderBase.FromXml(key), CType(key.Attributes("TValue").Value, TValue))
+                        collection.Add(keyProviderBase.FromXml(key), CType(CObj(key.Attributes("TValue").Value), TValue))
                     End If
                 Next
             ElseIf GetType(GartaNiaObject).IsAssignableFrom(GetType(TValue)) AndAlso (GetType(TKey).IsValueType OrElse GetType(TKey).Equals(GetType(String))) Then
@@ -315,7 +315,7 @@ Namespace Model
                 For Each key As XmlElement In element.ChildNodes
                     ' Every child is read here with no name check, and a missing TKey attribute
                     ' fails on the Value access.
-                    collection.Add(CType(key.Attributes("TKey").Value, TKey), valueProviderBase.FromXml(key))
+                    collection.Add(CType(CObj(key.Attributes("TKey").Value), TKey), valueProviderBase.FromXml(key))
                 Next
             ElseIf GetType(GartaNiaObject).IsAssignableFrom(GetType(TKey)) AndAlso GetType(GartaNiaObject).IsAssignableFrom(GetType(TValue)) Then
                 'If TKey is From GartaNiaObject  And TValue is From GartaNiaObject
@@ -372,7 +372,7 @@ Namespace Model
                             ' member name here makes Int32.Parse throw.
                             TKeyObj = System.Enum.ToObject(GetType(TKey), Int32.Parse(TKeyString))
                         Else
-                            TKeyObj = TKeyString
+                            TKeyObj = CObj(TKeyString)
                         End If
                         collection.Add(TKeyObj, valueProviderBase.FromXml(key))
                     End If
@@ -398,14 +398,14 @@ Namespace Model
                 'If TKey is Value Type or String And TValue is Value Type or String
                 For Each key As XmlElement In element.ChildNodes
                     If key.HasAttribute("TKey") Then
-                        collection.Add(CType(key.Attributes("TKey").Value, TKey), CType(key.Attributes("TValue").Value, TValue))
+                        collection.Add(CType(CObj(key.Attributes("TKey").Value), TKey), CType(CObj(key.Attributes("TValue").Value), TValue))
                     End If
                 Next
             ElseIf (GetType(TKey).IsValueType OrElse GetType(TKey).Equals(GetType(String))) AndAlso GetType(TValue).Equals(GetType(GartaNiaObjectList(Of String))) Then
                 'If TKey is From Value Type And TValue is GartaNiaObjectList Of String
                 For Each key As XmlElement In element.ChildNodes
                     If key.HasAttribute("TKey") Then
-                        Dim TKeyObj As TKey = CType(key.Attributes("TKey").Value, TKey)
+                        Dim TKeyObj As TKey = CType(CObj(key.Attributes("TKey").Value), TKey)
                         Dim TValueObj As GartaNiaObjectList(Of String) = GartaNiaObjectList(Of String).FromXmlString(key.Attributes("TValue").Value)
                         collection.Add(TKeyObj, CType(CObj(TValueObj), TValue))
                     End If
@@ -415,7 +415,7 @@ Namespace Model
                 For Each key As XmlElement In element.ChildNodes
                     Dim TValueObj As Byte() = Nothing
                     If key.HasAttribute("TKey") Then
-                        Dim TKeyObj As TKey = CType(key.Attributes("TKey").Value, TKey)
+                        Dim TKeyObj As TKey = CType(CObj(key.Attributes("TKey").Value), TKey)
                         Dim TValueString As String = key.Attributes("TValue").Value
                         ' An empty or missing TValue gives a Nothing entry, not an empty array,
                         ' mirroring how ToXmlNew writes Nothing.

@@ -559,7 +559,7 @@ Namespace Model
                 Case TableId.Form
                     Return GartaNia.Fundamentals.Model.WFForm.FormData.LoadById(provider, recordId, True)
                 Case TableId.FormFolder
-                    Return FormFolder.LoadById(provider, recordId)
+                    Return Global.GartaNia.Fundamentals.Model.WFForm.FormFolder.LoadById(provider, recordId)
                 Case TableId.Notification
                     Return Notification.Notification.LoadById(provider, recordId, True, False, False)
                 Case TableId.OrganizationalUnit
@@ -762,8 +762,8 @@ Namespace Model
                 Return CType(Me, Document).Title
             ElseIf TypeOf Me Is GartaNia.Fundamentals.Model.WFForm.FormData Then
                 Return CType(Me, GartaNia.Fundamentals.Model.WFForm.FormData).Name
-            ElseIf TypeOf Me Is FormFolder Then
-                Return CType(Me, FormFolder).Name
+            ElseIf TypeOf Me Is Global.GartaNia.Fundamentals.Model.WFForm.FormFolder Then
+                Return CType(Me, Global.GartaNia.Fundamentals.Model.WFForm.FormFolder).Name
             ElseIf TypeOf Me Is FileStatus Then
                 Return CType(Me, FileStatus).Status
             ElseIf TypeOf Me Is DocumentStatus Then
@@ -798,8 +798,8 @@ Namespace Model
                 Return CType(Me, Document).Id
             ElseIf TypeOf Me Is GartaNia.Fundamentals.Model.WFForm.FormData Then
                 Return CType(Me, GartaNia.Fundamentals.Model.WFForm.FormData).FormDataId
-            ElseIf TypeOf Me Is FormFolder Then
-                Return CType(Me, FormFolder).FormFolderId
+            ElseIf TypeOf Me Is Global.GartaNia.Fundamentals.Model.WFForm.FormFolder Then
+                Return CType(Me, Global.GartaNia.Fundamentals.Model.WFForm.FormFolder).FormFolderId
             ElseIf TypeOf Me Is GartaNia.Fundamentals.Model.AddressBook.Contact Then
                 Return CType(Me, GartaNia.Fundamentals.Model.AddressBook.Contact).ContactId
             ElseIf TypeOf Me Is User Then
@@ -816,16 +816,16 @@ Namespace Model
                 Return CType(Me, WebSiteThemeBackgroundImage).WebSiteThemeBackgroundImageId
             ElseIf TypeOf Me Is WebFile Then
                 Return CType(Me, WebFile).WebFileId
-            ElseIf TypeOf Me Is NodeBase Then
-                Return CType(Me, NodeBase).Id
+            ElseIf TypeOf Me Is Global.GartaNia.Fundamentals.Model.Nodes.NodeBase Then
+                Return CType(Me, Global.GartaNia.Fundamentals.Model.Nodes.NodeBase).Id
             ElseIf TypeOf Me Is OrganizationItem Then
                 Return CType(Me, OrganizationItem).Id
             ElseIf TypeOf Me Is Notification.Notification Then
                 Return CType(Me, Notification.Notification).NotificationId
             ElseIf TypeOf Me Is EnvironmentStatistics Then
                 Return CType(Me, EnvironmentStatistics).StatisticsId
-            ElseIf TypeOf Me Is Country Then
-                Return CType(Me, Country).CountryId
+            ElseIf TypeOf Me Is Global.GartaNia.Fundamentals.Model.AddressBook.Country Then
+                Return CType(Me, Global.GartaNia.Fundamentals.Model.AddressBook.Country).CountryId
             ElseIf TypeOf Me Is DocumentType Then
                 Return CType(Me, DocumentType).DocumentTypeId
             ElseIf TypeOf Me Is FileType Then
@@ -879,7 +879,7 @@ Namespace Model
             ElseIf TypeOf Me Is Model.Users.User Then
                 Return TableId.User
             ElseIf TypeOf Me Is Nodes.NodeBase Then
-                Return GartaNia.Fundamentals.Enums.Convert.NodeTypeToTableId(CType(Me, NodeBase).NodeType, True)
+                Return GartaNia.Fundamentals.Enums.Convert.NodeTypeToTableId(CType(Me, Global.GartaNia.Fundamentals.Model.Nodes.NodeBase).NodeType, True)
             Else
                 Return TableId.Unknown
             End If
@@ -913,7 +913,7 @@ Namespace Model
             ElseIf TypeOf Me Is Model.Users.User Then
                 Return NodeType.User
             ElseIf TypeOf Me Is Nodes.NodeBase Then
-                Return CType(Me, NodeBase).NodeType
+                Return CType(Me, Global.GartaNia.Fundamentals.Model.Nodes.NodeBase).NodeType
             Else
                 Return NodeType.Unknown
             End If

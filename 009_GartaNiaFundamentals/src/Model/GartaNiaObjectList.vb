@@ -1,13 +1,10 @@
-Imports System.Reflection
-Imports System.Xml
-Imports GartaNia.Fundamentals.Model.Providers
 
 Namespace Model
 
     ''' <summary>
     ''' List of GartaNia objects (or plain values) that writes itself to XML and reads itself back,
     ''' either through the provider of its item type or, for plain values and types with a Shared
-    ''' FromXml(XmlElement), without one. Written from its callers in the model and providers.
+    ''' FromXml(System.Xml.XmlElement), without one. Written from its callers in the model and providers.
     ''' Layout: one element (named by the caller, or "list") holding one child per item; objects
     ''' write their own element, plain values are written as &lt;TypeName&gt;value&lt;/TypeName&gt;.
     ''' </summary>
@@ -37,8 +34,8 @@ Namespace Model
         ''' <summary>
         ''' Writes the items into a new element named name under parentElement and returns it.
         ''' </summary>
-        Public Overridable Function ToXml(ByVal parentElement As XmlElement, ByVal name As String) As XmlElement
-            Dim currentElement As XmlElement = parentElement.OwnerDocument.CreateElement(name)
+        Public Overridable Function ToXml(ByVal parentElement As System.Xml.XmlElement, ByVal name As String) As System.Xml.XmlElement
+            Dim currentElement As System.Xml.XmlElement = parentElement.OwnerDocument.CreateElement(name)
             parentElement.AppendChild(currentElement)
             For Each item As T In Me
                 WriteItem(item, currentElement)
@@ -46,13 +43,13 @@ Namespace Model
             Return currentElement
         End Function
 
-        Public Overridable Function ToXml(ByVal parentElement As XmlElement) As XmlElement
+        Public Overridable Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
             Return ToXml(parentElement, DEFAULT_ELEMENT_NAME)
         End Function
 
-        Public Function ToXmlDocument() As XmlDocument
-            Dim doc As New XmlDocument
-            Dim element As XmlElement = doc.CreateElement(DEFAULT_ELEMENT_NAME)
+        Public Function ToXmlDocument() As System.Xml.XmlDocument
+            Dim doc As New System.Xml.XmlDocument
+            Dim element As System.Xml.XmlElement = doc.CreateElement(DEFAULT_ELEMENT_NAME)
             doc.AppendChild(element)
             For Each item As T In Me
                 WriteItem(item, element)
@@ -64,7 +61,7 @@ Namespace Model
             Return ToXmlDocument().OuterXml
         End Function
 
-        Private Shared Sub WriteItem(ByVal item As T, ByVal parentElement As XmlElement)
+        Private Shared Sub WriteItem(ByVal item As T, ByVal parentElement As System.Xml.XmlElement)
             Dim obj As Object = item
             If obj Is Nothing Then Return
             If TypeOf obj Is SerializableObject Then
@@ -72,7 +69,7 @@ Namespace Model
             ElseIf TypeOf obj Is Objects.IToXml Then
                 DirectCast(obj, Objects.IToXml).ToXml(parentElement)
             Else
-                Dim valueElement As XmlElement = parentElement.OwnerDocument.CreateElement(ValueElementName())
+                Dim valueElement As System.Xml.XmlElement = parentElement.OwnerDocument.CreateElement(ValueElementName())
                 If TypeOf obj Is [Enum] Then
                     valueElement.InnerText = CLng(obj).ToString(Globalization.CultureInfo.InvariantCulture)
                 ElseIf TypeOf obj Is Date Then
@@ -92,9 +89,9 @@ Namespace Model
 
         ''' <summary>
         ''' Reads one item from its element without a provider: plain values from the text, other
-        ''' types through their Public Shared FromXml(XmlElement).
+        ''' types through their Public Shared FromXml(System.Xml.XmlElement).
         ''' </summary>
-        Private Shared Function ReadItem(ByVal element As XmlElement) As T
+        Private Shared Function ReadItem(ByVal element As System.Xml.XmlElement) As T
             Dim itemType As Type = GetType(T)
             If itemType Is GetType(String) Then
                 Return CType(CObj(element.InnerText), T)
@@ -112,7 +109,7 @@ Namespace Model
             ElseIf itemType.IsPrimitive OrElse itemType Is GetType(Decimal) Then
                 Return CType(System.Convert.ChangeType(element.InnerText, itemType, Globalization.CultureInfo.InvariantCulture), T)
             End If
-            Dim method As MethodInfo = itemType.GetMethod("FromXml", BindingFlags.Public Or BindingFlags.Static Or BindingFlags.FlattenHierarchy, Nothing, New Type() {GetType(XmlElement)}, Nothing)
+            Dim method As System.Reflection.MethodInfo = itemType.GetMethod("FromXml", System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.Static Or System.Reflection.BindingFlags.FlattenHierarchy, Nothing, New Type() {GetType(System.Xml.XmlElement)}, Nothing)
             If method Is Nothing Then
                 Throw New NotSupportedException(String.Format("Type {0} cannot be read from XML without a provider", itemType.Name))
             End If
@@ -122,11 +119,11 @@ Namespace Model
         ''' <summary>
         ''' Reads every child element of currentElement as one item, without a provider.
         ''' </summary>
-        Public Shared Function FromXml(ByVal currentElement As XmlElement) As GartaNiaObjectList(Of T)
+        Public Shared Function FromXml(ByVal currentElement As System.Xml.XmlElement) As GartaNiaObjectList(Of T)
             Dim list As New GartaNiaObjectList(Of T)
             If currentElement Is Nothing Then Return list
-            For Each child As XmlNode In currentElement.ChildNodes
-                Dim element As XmlElement = TryCast(child, XmlElement)
+            For Each child As System.Xml.XmlNode In currentElement.ChildNodes
+                Dim element As System.Xml.XmlElement = TryCast(child, System.Xml.XmlElement)
                 If element IsNot Nothing Then list.Add(ReadItem(element))
             Next
             Return list
@@ -135,11 +132,11 @@ Namespace Model
         ''' <summary>
         ''' Reads every child element of currentElement as one item through the provider's FromXml.
         ''' </summary>
-        Public Shared Function FromXml(ByVal providerBase As ProviderBase(Of T), ByVal currentElement As XmlElement) As GartaNiaObjectList(Of T)
+        Public Shared Function FromXml(ByVal providerBase As Providers.ProviderBase(Of T), ByVal currentElement As System.Xml.XmlElement) As GartaNiaObjectList(Of T)
             Dim list As New GartaNiaObjectList(Of T)
             If currentElement Is Nothing Then Return list
-            For Each child As XmlNode In currentElement.ChildNodes
-                Dim element As XmlElement = TryCast(child, XmlElement)
+            For Each child As System.Xml.XmlNode In currentElement.ChildNodes
+                Dim element As System.Xml.XmlElement = TryCast(child, System.Xml.XmlElement)
                 If element IsNot Nothing Then list.Add(providerBase.FromXml(element))
             Next
             Return list
@@ -149,22 +146,22 @@ Namespace Model
         ''' Reads the child element called name of parentElement, as written by ToXml(parent, name).
         ''' Without such a child the result is Nothing, so the caller's list stays unloaded.
         ''' </summary>
-        Public Shared Function FromXml(ByVal providerBase As ProviderBase(Of T), ByVal parentElement As XmlElement, ByVal name As String) As GartaNiaObjectList(Of T)
-            Dim element As XmlElement = FindChild(parentElement, name)
+        Public Shared Function FromXml(ByVal providerBase As Providers.ProviderBase(Of T), ByVal parentElement As System.Xml.XmlElement, ByVal name As String) As GartaNiaObjectList(Of T)
+            Dim element As System.Xml.XmlElement = FindChild(parentElement, name)
             If element Is Nothing Then Return Nothing
             Return FromXml(providerBase, element)
         End Function
 
-        Public Shared Function FromXml(ByVal parentElement As XmlElement, ByVal name As String) As GartaNiaObjectList(Of T)
-            Dim element As XmlElement = FindChild(parentElement, name)
+        Public Shared Function FromXml(ByVal parentElement As System.Xml.XmlElement, ByVal name As String) As GartaNiaObjectList(Of T)
+            Dim element As System.Xml.XmlElement = FindChild(parentElement, name)
             If element Is Nothing Then Return Nothing
             Return FromXml(element)
         End Function
 
-        Private Shared Function FindChild(ByVal parentElement As XmlElement, ByVal name As String) As XmlElement
+        Private Shared Function FindChild(ByVal parentElement As System.Xml.XmlElement, ByVal name As String) As System.Xml.XmlElement
             If parentElement Is Nothing Then Return Nothing
-            For Each child As XmlNode In parentElement.ChildNodes
-                If TypeOf child Is XmlElement AndAlso child.Name = name Then Return DirectCast(child, XmlElement)
+            For Each child As System.Xml.XmlNode In parentElement.ChildNodes
+                If TypeOf child Is System.Xml.XmlElement AndAlso child.Name = name Then Return DirectCast(child, System.Xml.XmlElement)
             Next
             Return Nothing
         End Function
@@ -175,14 +172,14 @@ Namespace Model
         ''' </summary>
         Public Shared Function FromXmlString(ByVal xmlString As String) As GartaNiaObjectList(Of T)
             If String.IsNullOrEmpty(xmlString) Then Return New GartaNiaObjectList(Of T)
-            Dim doc As New XmlDocument
+            Dim doc As New System.Xml.XmlDocument
             doc.LoadXml(xmlString)
             Return FromXml(doc.DocumentElement)
         End Function
 
-        Public Shared Function FromXmlString(ByVal providerBase As ProviderBase(Of T), ByVal xmlString As String) As GartaNiaObjectList(Of T)
+        Public Shared Function FromXmlString(ByVal providerBase As Providers.ProviderBase(Of T), ByVal xmlString As String) As GartaNiaObjectList(Of T)
             If String.IsNullOrEmpty(xmlString) Then Return New GartaNiaObjectList(Of T)
-            Dim doc As New XmlDocument
+            Dim doc As New System.Xml.XmlDocument
             doc.LoadXml(xmlString)
             Return FromXml(providerBase, doc.DocumentElement)
         End Function
@@ -191,8 +188,41 @@ Namespace Model
         ''' Reads a list of TItem from xmlString through providerBase (the form some callers use on
         ''' an empty list instance).
         ''' </summary>
-        Public Shared Function FromXmlString(Of TItem)(ByVal providerBase As ProviderBase(Of TItem), ByVal xmlString As String) As GartaNiaObjectList(Of TItem)
+        Public Shared Function FromXmlString(Of TItem)(ByVal providerBase As Providers.ProviderBase(Of TItem), ByVal xmlString As String) As GartaNiaObjectList(Of TItem)
             Return GartaNiaObjectList(Of TItem).FromXmlString(providerBase, xmlString)
+        End Function
+
+#End Region
+
+#Region " Ids "
+
+        ''' <summary>
+        ''' True when an item has the id given. An item's id is its property named as its type
+        ''' with "Id" after it (WebColorTypeId of a WebColorType), else its property Id.
+        ''' </summary>
+        Public Function ContainsId(ByVal id As Integer) As Boolean
+            Dim idProperty As System.Reflection.PropertyInfo = Nothing
+            For Each item As T In Me
+                If item Is Nothing Then Continue For
+                If idProperty Is Nothing OrElse Not idProperty.DeclaringType.IsInstanceOfType(item) Then idProperty = GetIdProperty(item.GetType())
+                If idProperty Is Nothing Then Continue For
+                Dim value As Object = idProperty.GetValue(item, Nothing)
+                If value IsNot Nothing AndAlso System.Convert.ToInt32(value) = id Then Return True
+            Next
+            Return False
+        End Function
+
+        Private Shared Function GetIdProperty(ByVal itemType As Type) As System.Reflection.PropertyInfo
+            Dim flags As System.Reflection.BindingFlags = System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.IgnoreCase
+            Dim t As Type = itemType
+            While t IsNot Nothing
+                Dim p As System.Reflection.PropertyInfo = t.GetProperty(t.Name & "Id", flags)
+                If p IsNot Nothing AndAlso p.GetIndexParameters().Length = 0 Then Return p
+                t = t.BaseType
+            End While
+            Dim idProperty As System.Reflection.PropertyInfo = itemType.GetProperty("Id", flags)
+            If idProperty IsNot Nothing AndAlso idProperty.GetIndexParameters().Length = 0 Then Return idProperty
+            Return Nothing
         End Function
 
 #End Region
@@ -253,7 +283,7 @@ Namespace Model
         Private Shared Function PropertyValue(ByVal item As T, ByVal propertyName As String) As Object
             Dim obj As Object = item
             If obj Is Nothing OrElse String.IsNullOrEmpty(propertyName) Then Return Nothing
-            Dim prop As PropertyInfo = obj.GetType().GetProperty(propertyName, BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.IgnoreCase)
+            Dim prop As System.Reflection.PropertyInfo = obj.GetType().GetProperty(propertyName, System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.IgnoreCase)
             If prop Is Nothing OrElse prop.GetIndexParameters().Length > 0 Then Return Nothing
             Return prop.GetValue(obj, Nothing)
         End Function

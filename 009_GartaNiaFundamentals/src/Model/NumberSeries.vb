@@ -1,5 +1,3 @@
-Imports System.Xml
-Imports GartaNia.Fundamentals.Enums
 
 Namespace Model
     ''' <summary>
@@ -34,8 +32,8 @@ Namespace Model
             Return New NumberSeries(provider)
         End Function
 
-        Public Overrides Function ToXml(ByVal parentElement As XmlElement) As XmlElement
-            Dim element As XmlElement = MyBase.ToXml(parentElement)
+        Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+            Dim element As System.Xml.XmlElement = MyBase.ToXml(parentElement)
             SetAttribute(element, "numberSeriesId", NumberSeriesId)
             SetAttribute(element, "displayName", DisplayName)
             SetAttribute(element, "equation", Equation)
@@ -44,7 +42,7 @@ Namespace Model
             Return element
         End Function
 
-        Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As XmlElement) As NumberSeries
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As System.Xml.XmlElement) As NumberSeries
             If currentElement Is Nothing Then Throw New ArgumentNullException("currentElement")
             Dim result As New NumberSeries(provider)
             result.NumberSeriesId = GetInteger(currentElement, "numberSeriesId")
@@ -55,19 +53,32 @@ Namespace Model
             Return result
         End Function
 
-        Public Shared Function FromXml(ByVal provider As Provider, ByVal parentElement As XmlElement, ByVal name As String) As NumberSeries
-            Dim element As XmlElement = TryCast(parentElement.SelectSingleNode(name), XmlElement)
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal parentElement As System.Xml.XmlElement, ByVal name As String) As NumberSeries
+            Dim element As System.Xml.XmlElement = TryCast(parentElement.SelectSingleNode(name), System.Xml.XmlElement)
             If element Is Nothing Then Return Nothing
-            Return FromXml(provider, TryCast(element.FirstChild, XmlElement))
+            Return FromXml(provider, TryCast(element.FirstChild, System.Xml.XmlElement))
         End Function
 
-        Public Shared Function FromUserFriendlyXml(ByVal provider As Provider, ByVal currentElement As XmlElement, ByVal version As String) As NumberSeries
+        Public Shared Function FromUserFriendlyXml(ByVal provider As Provider, ByVal currentElement As System.Xml.XmlElement, ByVal version As String) As NumberSeries
             Return FromXml(provider, currentElement)
         End Function
 
         Public Shared Function LoadByType(ByVal provider As Provider, type As Model.NumberSeries.NumberSeriesType) As GartaNiaObjectList(Of Model.NumberSeries)
             If provider Is Nothing Then Throw New ArgumentNullException("provider")
             Return provider.NumberSeries.LoadByType(type)
+        End Function
+
+        ''' <summary>
+        ''' The number series templates are numbered by: the one the Template_NumberSeries setting
+        ''' names; Nothing when the setting names none.
+        ''' </summary>
+        Public Shared Function GetTemplateNumberSeries(ByVal provider As Provider) As Model.NumberSeries
+            Dim templateSetting As Model.Setting.Setting = Model.Settings.AllSettings(Model.Setting.SettingEnum.Template_NumberSeries)
+            If templateSetting Is Nothing OrElse templateSetting.Value Is Nothing Then Return Nothing
+            Dim valueString As String = templateSetting.Value(Model.Setting.TypeSetting.UserSetting, False)
+            Dim numberSeriesId As Integer
+            If Not Integer.TryParse(valueString, numberSeriesId) OrElse numberSeriesId <= 0 Then Return Nothing
+            Return LoadById(provider, numberSeriesId)
         End Function
 
         Public Shared Function LoadById(ByVal provider As Provider, numberSeriesId As Integer) As Model.NumberSeries

@@ -1,5 +1,3 @@
-Imports System.Xml
-Imports GartaNia.Fundamentals.Enums
 
 Namespace Model
     ''' <summary>
@@ -27,8 +25,8 @@ Namespace Model
             Return New NumberSeriesYear(provider)
         End Function
 
-        Public Overrides Function ToXml(ByVal parentElement As XmlElement) As XmlElement
-            Dim element As XmlElement = MyBase.ToXml(parentElement)
+        Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+            Dim element As System.Xml.XmlElement = MyBase.ToXml(parentElement)
             SetAttribute(element, "numberSeriesYearId", NumberSeriesYearId)
             SetAttribute(element, "numberSeriesId", NumberSeriesId)
             SetAttribute(element, "year", Year)
@@ -36,7 +34,7 @@ Namespace Model
             Return element
         End Function
 
-        Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As XmlElement) As NumberSeriesYear
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As System.Xml.XmlElement) As NumberSeriesYear
             If currentElement Is Nothing Then Throw New ArgumentNullException("currentElement")
             Dim result As New NumberSeriesYear(provider)
             result.NumberSeriesYearId = GetInteger(currentElement, "numberSeriesYearId")
@@ -46,13 +44,13 @@ Namespace Model
             Return result
         End Function
 
-        Public Shared Function FromXml(ByVal provider As Provider, ByVal parentElement As XmlElement, ByVal name As String) As NumberSeriesYear
-            Dim element As XmlElement = TryCast(parentElement.SelectSingleNode(name), XmlElement)
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal parentElement As System.Xml.XmlElement, ByVal name As String) As NumberSeriesYear
+            Dim element As System.Xml.XmlElement = TryCast(parentElement.SelectSingleNode(name), System.Xml.XmlElement)
             If element Is Nothing Then Return Nothing
-            Return FromXml(provider, TryCast(element.FirstChild, XmlElement))
+            Return FromXml(provider, TryCast(element.FirstChild, System.Xml.XmlElement))
         End Function
 
-        Public Shared Function FromUserFriendlyXml(ByVal provider As Provider, ByVal currentElement As XmlElement, ByVal version As String) As NumberSeriesYear
+        Public Shared Function FromUserFriendlyXml(ByVal provider As Provider, ByVal currentElement As System.Xml.XmlElement, ByVal version As String) As NumberSeriesYear
             Return FromXml(provider, currentElement)
         End Function
 

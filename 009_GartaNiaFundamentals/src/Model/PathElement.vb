@@ -1,5 +1,3 @@
-Imports System.Xml
-Imports GartaNia.Fundamentals.Enums
 
 Namespace Model
     ''' <summary>
@@ -28,8 +26,8 @@ Namespace Model
             Return New PathElement(provider)
         End Function
 
-        Public Overrides Function ToXml(ByVal parentElement As XmlElement) As XmlElement
-            Dim element As XmlElement = MyBase.ToXml(parentElement)
+        Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+            Dim element As System.Xml.XmlElement = MyBase.ToXml(parentElement)
             SetAttribute(element, "id", Id)
             SetAttribute(element, "parentId", ParentId)
             SetAttribute(element, "name", Name)
@@ -38,7 +36,7 @@ Namespace Model
             Return element
         End Function
 
-        Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As XmlElement) As PathElement
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As System.Xml.XmlElement) As PathElement
             If currentElement Is Nothing Then Throw New ArgumentNullException("currentElement")
             Dim result As New PathElement(provider)
             result.Id = GetInteger(currentElement, "id")
@@ -49,13 +47,13 @@ Namespace Model
             Return result
         End Function
 
-        Public Shared Function FromXml(ByVal provider As Provider, ByVal parentElement As XmlElement, ByVal name As String) As PathElement
-            Dim element As XmlElement = TryCast(parentElement.SelectSingleNode(name), XmlElement)
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal parentElement As System.Xml.XmlElement, ByVal name As String) As PathElement
+            Dim element As System.Xml.XmlElement = TryCast(parentElement.SelectSingleNode(name), System.Xml.XmlElement)
             If element Is Nothing Then Return Nothing
-            Return FromXml(provider, TryCast(element.FirstChild, XmlElement))
+            Return FromXml(provider, TryCast(element.FirstChild, System.Xml.XmlElement))
         End Function
 
-        Public Shared Function FromUserFriendlyXml(ByVal provider As Provider, ByVal currentElement As XmlElement, ByVal version As String) As PathElement
+        Public Shared Function FromUserFriendlyXml(ByVal provider As Provider, ByVal currentElement As System.Xml.XmlElement, ByVal version As String) As PathElement
             Return FromXml(provider, currentElement)
         End Function
 

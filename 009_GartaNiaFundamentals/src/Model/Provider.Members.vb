@@ -1,5 +1,3 @@
-Imports System.IO
-Imports GartaNia.Fundamentals.Model.Providers
 
 Namespace Model
 	''' <summary>
@@ -127,7 +125,7 @@ Namespace Model
 		Public Shared Property CacheFolderPath As String
 			Get
 				If String.IsNullOrEmpty(_CacheFolderPath) Then
-					_CacheFolderPath = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "GartaNia", "Cache")
+					_CacheFolderPath = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "GartaNia", "Cache")
 				End If
 				Return _CacheFolderPath
 			End Get
@@ -139,15 +137,15 @@ Namespace Model
 		''' <summary>
 		''' The part providers of the shared offline provider, each a cache for its node type.
 		''' </summary>
-		Private Shared Function CacheProviders() As List(Of ProviderBaseClass)
-			Dim result As New List(Of ProviderBaseClass)
+		Private Shared Function CacheProviders() As List(Of Providers.ProviderBaseClass)
+			Dim result As New List(Of Providers.ProviderBaseClass)
 			Dim offline As Provider = SharedOfflineProvider
 			If offline Is Nothing Then Return result
 			For Each p As Reflection.PropertyInfo In offline.GetType().GetProperties(Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance)
-				If p.GetIndexParameters().Length = 0 AndAlso GetType(ProviderBaseClass).IsAssignableFrom(p.PropertyType) Then
-					Dim part As ProviderBaseClass = Nothing
+				If p.GetIndexParameters().Length = 0 AndAlso GetType(Providers.ProviderBaseClass).IsAssignableFrom(p.PropertyType) Then
+					Dim part As Providers.ProviderBaseClass = Nothing
 					Try
-						part = TryCast(p.GetValue(offline, Nothing), ProviderBaseClass)
+						part = TryCast(p.GetValue(offline, Nothing), Providers.ProviderBaseClass)
 					Catch ex As Reflection.TargetInvocationException
 						' A part the offline storage does not serve.
 					End Try
@@ -157,8 +155,8 @@ Namespace Model
 			Return result
 		End Function
 
-		Public Shared Function GetCacheProviderByNodeType(ByVal nodeType As Enums.NodeType) As ProviderBaseClass
-			For Each part As ProviderBaseClass In CacheProviders()
+		Public Shared Function GetCacheProviderByNodeType(ByVal nodeType As Enums.NodeType) As Providers.ProviderBaseClass
+			For Each part As Providers.ProviderBaseClass In CacheProviders()
 				Dim partNodeType As Enums.NodeType
 				Try
 					partNodeType = part.NodeType
@@ -170,9 +168,9 @@ Namespace Model
 			Return Nothing
 		End Function
 
-		Public Shared Function GetCacheProvidersWhereOfflineExists() As List(Of ProviderBaseClass)
-			Dim result As New List(Of ProviderBaseClass)
-			For Each part As ProviderBaseClass In CacheProviders()
+		Public Shared Function GetCacheProvidersWhereOfflineExists() As List(Of Providers.ProviderBaseClass)
+			Dim result As New List(Of Providers.ProviderBaseClass)
+			For Each part As Providers.ProviderBaseClass In CacheProviders()
 				Try
 					If part.IsOfflineExists() Then result.Add(part)
 				Catch ex As Exception
@@ -186,7 +184,7 @@ Namespace Model
 		''' Empties the offline cache of the part provider for nodeType, if there is one.
 		''' </summary>
 		Public Shared Sub ClearCashe(ByVal nodeType As Enums.NodeType)
-			Dim part As ProviderBaseClass = GetCacheProviderByNodeType(nodeType)
+			Dim part As Providers.ProviderBaseClass = GetCacheProviderByNodeType(nodeType)
 			If part IsNot Nothing Then part.ClearCashe()
 		End Sub
 

@@ -125,6 +125,16 @@ Namespace Model
                 _ExplorerCellFormattingRuleList = Value
             End Set
         End Property
+
+        ''' <summary>The rules as held, without a load: the list a provider fills.</summary>
+        Public Property CellFormattingRules As GartaNiaObjectList(Of ExplorerCellFormattingRule)
+            Get
+                Return ExplorerCellFormattingRuleList(False)
+            End Get
+            Set(value As GartaNiaObjectList(Of ExplorerCellFormattingRule))
+                ExplorerCellFormattingRuleList(False) = value
+            End Set
+        End Property
         Private _ExplorerCellFormattingRuleList As GartaNiaObjectList(Of ExplorerCellFormattingRule)
 
         Public Const NumericPatternMaxLength As Integer = 255

@@ -188,10 +188,10 @@ Namespace Model
                 ' Reading AllSettings below can call LoadNew when the dictionary is empty, so that
                 ' load runs while this lock is held.
                 SyncLock _AllSettingsLockObject
-                    If AllSettings IsNot Nothing AndAlso AllSettings.ContainsKey(setting) Then
-                        Return AllSettings.Item(setting)
+                    If AllSettings() IsNot Nothing AndAlso AllSettings().ContainsKey(setting) Then
+                        Return AllSettings().Item(setting)
                     End If
-                    If AllSettings Is Nothing OrElse AllSettings.ContainsKey(setting) = False Then
+                    If AllSettings() Is Nothing OrElse AllSettings().ContainsKey(setting) = False Then
                         If GartaNia.Fundamentals.Model.Setting.Values.IsSettingObsolete(setting) = False Then
                             Dim newSetting As New GartaNia.Fundamentals.Model.Setting.Setting(SharedProvider, setting, String.Empty)
                             Dim settingValue As GartaNia.Fundamentals.Model.Setting.Value = GartaNia.Fundamentals.Model.Setting.Setting.LoadBySettingId(SharedProvider, newSetting.cpg)
@@ -207,7 +207,7 @@ Namespace Model
                 End SyncLock
             End Get
             Set(value As Setting.Setting)
-                AllSettings.Item(setting) = value
+                AllSettings().Item(setting) = value
             End Set
         End Property
 
@@ -1528,7 +1528,7 @@ Namespace Model
                 Dim countAddresses As Integer = 0
                 Dim listAddresses As String = SystemInfoAdminsGetEmailsString(provider, countAddresses)
                 If String.IsNullOrEmpty(listAddresses) = True Then Return result
-                Dim user As User = Users.User.LoadById(provider, userId, False, False)
+                Dim user As Global.GartaNia.Fundamentals.Model.Users.User = Users.User.LoadById(provider, userId, False, False)
                 If user Is Nothing OrElse String.IsNullOrEmpty(user.UserName) Then Return result
                 Dim message As Email.EmailMessage = Email.EmailMessage.Create(provider)
                 With message

@@ -1,4 +1,3 @@
-Imports System.Xml
 
 Namespace Objects
   ''' <summary>
@@ -14,8 +13,8 @@ Namespace Objects
       MyBase.New()
     End Sub
 
-    Public Overridable Function ToXml(ByVal parentElement As XmlElement) As XmlElement
-      Dim currentElement As XmlElement = parentElement.OwnerDocument.CreateElement(Me.GetType.Name)
+    Public Overridable Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+      Dim currentElement As System.Xml.XmlElement = parentElement.OwnerDocument.CreateElement(Me.GetType.Name)
       parentElement.AppendChild(currentElement)
       For Each item As T In Me
         Dim objectItem As ObjectBase = TryCast(CObj(item), ObjectBase)
@@ -28,15 +27,15 @@ Namespace Objects
     ''' Adds one item per child element of currentElement. The element must carry the list's type
     ''' name, as ObjectBase.FromXml demands for single objects.
     ''' </summary>
-    Public Overridable Sub FromXml(ByVal currentElement As XmlElement)
+    Public Overridable Sub FromXml(ByVal currentElement As System.Xml.XmlElement)
       If currentElement Is Nothing Then
         Throw New ArgumentNullException("currentElement", String.Format("Class {0}", Me.GetType.ToString))
       End If
       If currentElement.Name <> Me.GetType.Name Then
         Throw New Exception(String.Format("The object {0} was called with a xml element that was not valid", Me.GetType.Name))
       End If
-      For Each child As XmlNode In currentElement.ChildNodes
-        Dim childElement As XmlElement = TryCast(child, XmlElement)
+      For Each child As System.Xml.XmlNode In currentElement.ChildNodes
+        Dim childElement As System.Xml.XmlElement = TryCast(child, System.Xml.XmlElement)
         If childElement IsNot Nothing Then
           Dim item As T = CType(Activator.CreateInstance(GetType(T)), T)
           Dim objectItem As ObjectBase = TryCast(CObj(item), ObjectBase)

@@ -1,5 +1,3 @@
-Imports System.Security.Cryptography
-Imports System.Text
 
 Namespace Global.GartaNia.Scrypt
 
@@ -39,10 +37,10 @@ Namespace Global.GartaNia.Scrypt
         Public Function Encode(text As String) As String
             If text Is Nothing Then Throw New ArgumentNullException(NameOf(text))
             Dim salt(SALT_LENGTH - 1) As Byte
-            Using rng As New RNGCryptoServiceProvider()
+            Using rng As New System.Security.Cryptography.RNGCryptoServiceProvider()
                 rng.GetBytes(salt)
             End Using
-            Dim key As Byte() = DeriveKey(Encoding.UTF8.GetBytes(text), salt, _IterationCount, _BlockSize, _ThreadCount, KEY_LENGTH)
+            Dim key As Byte() = DeriveKey(System.Text.Encoding.UTF8.GetBytes(text), salt, _IterationCount, _BlockSize, _ThreadCount, KEY_LENGTH)
             Return String.Concat(PREFIX, _IterationCount, "$", _BlockSize, "$", _ThreadCount, "$", System.Convert.ToBase64String(salt), "$", System.Convert.ToBase64String(key))
         End Function
 
@@ -64,7 +62,7 @@ Namespace Global.GartaNia.Scrypt
                 Return False
             End Try
             If expected.Length = 0 OrElse salt.Length < 8 Then Return False
-            Dim actual As Byte() = DeriveKey(Encoding.UTF8.GetBytes(text), salt, n, r, p, expected.Length)
+            Dim actual As Byte() = DeriveKey(System.Text.Encoding.UTF8.GetBytes(text), salt, n, r, p, expected.Length)
             ' Every byte is compared, so the time taken does not tell where a difference lies.
             Dim diff As Integer = 0
             For i As Integer = 0 To expected.Length - 1
@@ -160,7 +158,7 @@ Namespace Global.GartaNia.Scrypt
         End Function
 
         Private Shared Function Pbkdf2Sha256(password As Byte(), salt As Byte(), length As Integer) As Byte()
-            Using kdf As New Rfc2898DeriveBytes(password, salt, 1, HashAlgorithmName.SHA256)
+            Using kdf As New System.Security.Cryptography.Rfc2898DeriveBytes(password, salt, 1, System.Security.Cryptography.HashAlgorithmName.SHA256)
                 Return kdf.GetBytes(length)
             End Using
         End Function

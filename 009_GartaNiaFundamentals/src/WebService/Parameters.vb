@@ -94,12 +94,12 @@ Public Class Parameters
         If rf Is Nothing Then rf = New Collections.Specialized.NameValueCollection
         ' A null value is sent as an empty string instead of being rejected.
         If value IsNot Nothing Then
-            If TypeOf value Is Address Then
-                rf(parameter) = CType(value, Address).ToXmlString()
-            ElseIf TypeOf value Is EmailAddress Then
-                rf(parameter) = CType(value, EmailAddress).ToXmlString()
-            ElseIf TypeOf value Is Phone Then
-                rf(parameter) = CType(value, Phone).ToXmlString()
+            If TypeOf value Is Global.GartaNia.Fundamentals.Model.Users.Address Then
+                rf(parameter) = CType(value, Global.GartaNia.Fundamentals.Model.Users.Address).ToXmlString()
+            ElseIf TypeOf value Is Global.GartaNia.Fundamentals.Model.Users.EmailAddress Then
+                rf(parameter) = CType(value, Global.GartaNia.Fundamentals.Model.Users.EmailAddress).ToXmlString()
+            ElseIf TypeOf value Is Global.GartaNia.Fundamentals.Model.Users.Phone Then
+                rf(parameter) = CType(value, Global.GartaNia.Fundamentals.Model.Users.Phone).ToXmlString()
             ElseIf TypeOf value Is CheckInParameters Then
                 rf(parameter) = CType(value, CheckInParameters).ToXmlString()
             Else

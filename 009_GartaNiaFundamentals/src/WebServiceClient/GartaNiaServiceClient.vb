@@ -1,4 +1,3 @@
-Imports Newtonsoft.Json
 
 Namespace WebServiceClient
 
@@ -14,20 +13,20 @@ Namespace WebServiceClient
         Inherits ServiceClient
 
         Public Class ExecuteRequest
-            <JsonProperty("header")>
+            <Newtonsoft.Json.JsonProperty("header")>
             Public Property Header As String
-            <JsonProperty("job")>
+            <Newtonsoft.Json.JsonProperty("job")>
             Public Property Job As Integer
-            <JsonProperty("request")>
+            <Newtonsoft.Json.JsonProperty("request")>
             Public Property Request As String
         End Class
 
         Public Class ExecuteBatchRequest
-            <JsonProperty("header")>
+            <Newtonsoft.Json.JsonProperty("header")>
             Public Property Header As String
-            <JsonProperty("jobs")>
+            <Newtonsoft.Json.JsonProperty("jobs")>
             Public Property Jobs As String
-            <JsonProperty("request")>
+            <Newtonsoft.Json.JsonProperty("request")>
             Public Property Request As String
         End Class
 

@@ -1,7 +1,6 @@
 ' Window functions of user32 that the add-in calls through WinAPI and DPIAwareAPI, which the first
 ' commit lacks. Where user32 is absent (not Windows), they answer as for "no window": a zero handle,
 ' and the thread's DPI awareness is left as it is.
-Imports System.Runtime.InteropServices
 
 ''' <summary>The active window of the calling thread's message queue.</summary>
 Public NotInheritable Class WinAPI
@@ -9,7 +8,7 @@ Public NotInheritable Class WinAPI
     Private Sub New()
     End Sub
 
-    <DllImport("user32.dll", EntryPoint:="GetActiveWindow")>
+    <System.Runtime.InteropServices.DllImport("user32.dll", EntryPoint:="GetActiveWindow")>
     Private Shared Function NativeGetActiveWindow() As IntPtr
     End Function
 
@@ -35,11 +34,11 @@ Public NotInheritable Class DPIAwareAPI
     Private Sub New()
     End Sub
 
-    <DllImport("user32.dll")>
+    <System.Runtime.InteropServices.DllImport("user32.dll")>
     Private Shared Function GetWindowDpiAwarenessContext(ByVal hwnd As IntPtr) As IntPtr
     End Function
 
-    <DllImport("user32.dll")>
+    <System.Runtime.InteropServices.DllImport("user32.dll")>
     Private Shared Function SetThreadDpiAwarenessContext(ByVal dpiContext As IntPtr) As IntPtr
     End Function
 

@@ -1,7 +1,6 @@
 ' The members of OutlookMail that its base class (Common.ImportOutlookMessages.Mail) requires and its
 ' own code calls, which the first commit lacks: the dates, the item kind and saving or closing the
 ' Outlook item it wraps. They read and call the item late-bound, as the rest of the class does.
-Imports Outlook = Microsoft.Office.Interop.Outlook
 
 Partial Public Class OutlookMail
 

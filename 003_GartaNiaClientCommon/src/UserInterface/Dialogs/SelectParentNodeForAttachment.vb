@@ -788,7 +788,7 @@ Partial Class SelectParentNodeForAttachment
                 If Not String.IsNullOrEmpty(documentNode.Extension) Then
                     img = Fundamentals.Model.Document.GetImageWithIgnoreShortcutAndLock(documentNode)
                 End If
-                bmp = Client.Icons.DocumentImages.GetBitmapForDocument(New Client.Icons.DocumentImageParams() With {.ImageEnum = img, .Extension = documentNode.Extension.ToLower, .ImageResolution = Fundamentals.Enums.ImageResolution.Ressource16, .IsShortcut = documentNode.IsShortCut, .IsLocked = documentNode.Locked, .IsConfidential = documentNode.ShowDocumentAsConfidential, .CertifiedBySigning = documentNode.CertifiedBySigning, .ConvertToBlackAndWhite = documentNode.ShowIconInGreyTone}, Document)
+                bmp = Client.Icons.DocumentImages.GetBitmapForDocument(New Client.Icons.DocumentImageParams() With {.ImageEnum = img, .Extension = documentNode.Extension.ToLower, .ImageResolution = Fundamentals.Enums.ImageResolution.Ressource16, .IsShortcut = documentNode.IsShortCut, .IsLocked = documentNode.Locked, .IsConfidential = documentNode.ShowDocumentAsConfidential, .CertifiedBySigning = documentNode.CertifiedBySigning, .ConvertToBlackAndWhite = documentNode.ShowIconInGreyTone}, documentNode)
             End If
             If bmp Is Nothing Then
                 bmp = Images.GetBitmap(img, Fundamentals.Enums.ImageResolution.Ressource16)

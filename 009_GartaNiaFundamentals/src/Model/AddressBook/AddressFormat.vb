@@ -106,6 +106,16 @@ Namespace Model.AddressBook
 		''' <remarks></remarks>
 		Public Property Name() As String
 
+		''' <summary>LocalFormats under the name its callers use.</summary>
+		Public Property AddressFormatCountries(Optional ByVal loadAllowed As Boolean = False) As GartaNiaObjectList(Of AddressFormatCountry)
+			Get
+				Return LocalFormats(loadAllowed)
+			End Get
+			Set(ByVal value As GartaNiaObjectList(Of AddressFormatCountry))
+				LocalFormats(loadAllowed) = value
+			End Set
+		End Property
+
 		''' <summary>
 		''' Country specific formats of the addressFormat. Loaded on first access if loading is allowed.
 		''' </summary>

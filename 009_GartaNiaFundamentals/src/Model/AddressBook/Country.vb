@@ -107,6 +107,16 @@ Namespace Model.AddressBook
 			End Set
 		End Property
 
+		''' <summary>Aliases under the name its callers use.</summary>
+		Public Property CountryAliases(Optional ByVal loadAllowed As Boolean = False) As GartaNiaObjectList(Of CountryAlias)
+			Get
+				Return Aliases(loadAllowed)
+			End Get
+			Set(ByVal value As GartaNiaObjectList(Of CountryAlias))
+				Aliases(loadAllowed) = value
+			End Set
+		End Property
+
 		Private _AddedAliases As GartaNiaObjectList(Of CountryAlias)
 		''' <summary>
 		''' Created empty on first read, so this getter never returns Nothing.

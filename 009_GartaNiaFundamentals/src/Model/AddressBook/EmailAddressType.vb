@@ -1,5 +1,3 @@
-Imports System.Xml
-Imports GartaNia.Fundamentals.Enums
 
 Namespace Model.AddressBook
     ''' <summary>
@@ -47,8 +45,8 @@ Namespace Model.AddressBook
             Return New EmailAddressType(provider)
         End Function
 
-        Public Overrides Function ToXml(ByVal parentElement As XmlElement) As XmlElement
-            Dim element As XmlElement = MyBase.ToXml(parentElement)
+        Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+            Dim element As System.Xml.XmlElement = MyBase.ToXml(parentElement)
             SetAttribute(element, "emailAddressTypeId", EmailAddressTypeId)
             SetAttribute(element, "name", Name)
             SetAttribute(element, "showOnCompany", ShowOnCompany)
@@ -59,7 +57,7 @@ Namespace Model.AddressBook
             Return element
         End Function
 
-        Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As XmlElement) As EmailAddressType
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As System.Xml.XmlElement) As EmailAddressType
             If currentElement Is Nothing Then Throw New ArgumentNullException("currentElement")
             Dim result As New EmailAddressType(provider)
             result.EmailAddressTypeId = GetInteger(currentElement, "emailAddressTypeId")
@@ -72,13 +70,13 @@ Namespace Model.AddressBook
             Return result
         End Function
 
-        Public Shared Function FromXml(ByVal provider As Provider, ByVal parentElement As XmlElement, ByVal name As String) As EmailAddressType
-            Dim element As XmlElement = TryCast(parentElement.SelectSingleNode(name), XmlElement)
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal parentElement As System.Xml.XmlElement, ByVal name As String) As EmailAddressType
+            Dim element As System.Xml.XmlElement = TryCast(parentElement.SelectSingleNode(name), System.Xml.XmlElement)
             If element Is Nothing Then Return Nothing
-            Return FromXml(provider, TryCast(element.FirstChild, XmlElement))
+            Return FromXml(provider, TryCast(element.FirstChild, System.Xml.XmlElement))
         End Function
 
-        Public Shared Function FromUserFriendlyXml(ByVal provider As Provider, ByVal currentElement As XmlElement, ByVal version As String) As EmailAddressType
+        Public Shared Function FromUserFriendlyXml(ByVal provider As Provider, ByVal currentElement As System.Xml.XmlElement, ByVal version As String) As EmailAddressType
             Return FromXml(provider, currentElement)
         End Function
 

@@ -124,5 +124,35 @@ Namespace Model.AddressBook
             End Get
         End Property
 
+
+        Private _ContactCompanies As GartaNiaDictionary(Of Company, ContactPosition)
+
+        ''' <summary>
+        ''' The companies the person is related to, each with the person's position there; loaded
+        ''' on first read.
+        ''' </summary>
+        Public Property ContactCompanies As GartaNiaDictionary(Of Company, ContactPosition)
+            Get
+                If _ContactCompanies Is Nothing AndAlso Provider IsNot Nothing AndAlso ContactId > 0 Then
+                    _ContactCompanies = Contact.LoadCompaniesByPersonId(Provider, ContactId)
+                End If
+                Return _ContactCompanies
+            End Get
+            Set(value As GartaNiaDictionary(Of Company, ContactPosition))
+                _ContactCompanies = value
+            End Set
+        End Property
+
+        ''' <summary>
+        ''' The birth dates (DDMMYY) for which the CPR register has issued numbers that do not pass
+        ''' the modulus 11 check; a number with one of these dates is valid without it.
+        ''' </summary>
+        Private Shared ReadOnly CPR_DDMMYY_EXCEPTIONS As String() = {"010160", "010164", "010165", "010166", "010169", "010170", "010174", "010180", "010182", "010184", "010185", "010186", "010187", "010188", "010189", "010190", "010192"}
+
+        Public Shared Function CPR_IsDDMMYYException(ByVal datePart As String) As Boolean
+            If String.IsNullOrEmpty(datePart) Then Return False
+            Return Array.IndexOf(CPR_DDMMYY_EXCEPTIONS, datePart.Trim()) >= 0
+        End Function
+
     End Class
 End Namespace

@@ -1,5 +1,3 @@
-Imports System.Xml
-Imports GartaNia.Fundamentals.Enums
 
 Namespace Model.AddressBook
     ''' <summary>
@@ -51,8 +49,8 @@ Namespace Model.AddressBook
             Return New PhoneType(provider)
         End Function
 
-        Public Overrides Function ToXml(ByVal parentElement As XmlElement) As XmlElement
-            Dim element As XmlElement = MyBase.ToXml(parentElement)
+        Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+            Dim element As System.Xml.XmlElement = MyBase.ToXml(parentElement)
             SetAttribute(element, "phoneTypeId", PhoneTypeId)
             SetAttribute(element, "name", Name)
             SetAttribute(element, "outlookType", CInt(OutlookType))
@@ -63,7 +61,7 @@ Namespace Model.AddressBook
             Return element
         End Function
 
-        Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As XmlElement) As PhoneType
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As System.Xml.XmlElement) As PhoneType
             If currentElement Is Nothing Then Throw New ArgumentNullException("currentElement")
             Dim result As New PhoneType(provider)
             result.PhoneTypeId = GetInteger(currentElement, "phoneTypeId")
@@ -76,13 +74,13 @@ Namespace Model.AddressBook
             Return result
         End Function
 
-        Public Shared Function FromXml(ByVal provider As Provider, ByVal parentElement As XmlElement, ByVal name As String) As PhoneType
-            Dim element As XmlElement = TryCast(parentElement.SelectSingleNode(name), XmlElement)
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal parentElement As System.Xml.XmlElement, ByVal name As String) As PhoneType
+            Dim element As System.Xml.XmlElement = TryCast(parentElement.SelectSingleNode(name), System.Xml.XmlElement)
             If element Is Nothing Then Return Nothing
-            Return FromXml(provider, TryCast(element.FirstChild, XmlElement))
+            Return FromXml(provider, TryCast(element.FirstChild, System.Xml.XmlElement))
         End Function
 
-        Public Shared Function FromUserFriendlyXml(ByVal provider As Provider, ByVal currentElement As XmlElement, ByVal version As String) As PhoneType
+        Public Shared Function FromUserFriendlyXml(ByVal provider As Provider, ByVal currentElement As System.Xml.XmlElement, ByVal version As String) As PhoneType
             Return FromXml(provider, currentElement)
         End Function
 

@@ -1,5 +1,3 @@
-Imports System.Xml
-Imports GartaNia.Fundamentals.Enums
 
 Namespace Model.Alert
     ''' <summary>
@@ -200,8 +198,8 @@ Namespace Model.Alert
         ''' The element is named "Alert" whatever the subclass, so FromXml can read it back and make
         ''' the subclass from eventType.
         ''' </summary>
-        Public Overrides Function ToXml(ByVal parentElement As XmlElement) As XmlElement
-            Dim element As XmlElement = parentElement.OwnerDocument.CreateElement(GetType(Alert).Name)
+        Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+            Dim element As System.Xml.XmlElement = parentElement.OwnerDocument.CreateElement(GetType(Alert).Name)
             parentElement.AppendChild(element)
             PackXml()
             SetAttribute(element, "alertId", AlertId)
@@ -227,7 +225,7 @@ Namespace Model.Alert
             Return element
         End Function
 
-        Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As XmlElement) As Alert
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As System.Xml.XmlElement) As Alert
             If currentElement Is Nothing Then Throw New ArgumentNullException("currentElement")
             Dim result As Alert = Create(provider, CType(GetInteger(currentElement, "eventType"), AlertEventType))
             result.AlertId = GetInteger(currentElement, "alertId")

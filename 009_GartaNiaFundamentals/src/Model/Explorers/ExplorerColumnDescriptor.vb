@@ -301,6 +301,29 @@ Namespace Model.Explorers
             End Set
         End Property
 
+        ''' <summary>
+        ''' The column's cell formatting rules, as ExplorerCellFormattingRuleList(loadFromServer):
+        ''' column(loadFromServer) and CellFormattings(loadFromServer) read them.
+        ''' </summary>
+        Default Public Property CellFormattings(ByVal loadFromServer As Boolean) As GartaNiaObjectList(Of ExplorerCellFormattingRule)
+            Get
+                Return ExplorerCellFormattingRuleList(loadFromServer)
+            End Get
+            Set(value As GartaNiaObjectList(Of ExplorerCellFormattingRule))
+                ExplorerCellFormattingRuleList(loadFromServer) = value
+            End Set
+        End Property
+
+        ''' <summary>The rules as held, without a load: the list a provider fills.</summary>
+        Public Property CellFormattingRules As GartaNiaObjectList(Of ExplorerCellFormattingRule)
+            Get
+                Return ExplorerCellFormattingRuleList(False)
+            End Get
+            Set(value As GartaNiaObjectList(Of ExplorerCellFormattingRule))
+                ExplorerCellFormattingRuleList(False) = value
+            End Set
+        End Property
+
         Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
             Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 

@@ -1,4 +1,3 @@
-Imports System.Xml
 
 Namespace Model.GeneralZIP
     ''' <summary>
@@ -18,8 +17,8 @@ Namespace Model.GeneralZIP
         Public Property NodeType As Enums.NodeType
         Public Property Children As New GartaNiaObjectList(Of ZipNode)
 
-        Public Overrides Function ToXml(ByVal parentElement As XmlElement) As XmlElement
-            Dim element As XmlElement = parentElement.OwnerDocument.CreateElement(GetType(ZipNode).Name)
+        Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+            Dim element As System.Xml.XmlElement = parentElement.OwnerDocument.CreateElement(GetType(ZipNode).Name)
             parentElement.AppendChild(element)
             SetAttribute(element, "name", Name)
             SetAttribute(element, "nodeId", NodeId)
@@ -30,14 +29,14 @@ Namespace Model.GeneralZIP
             Return element
         End Function
 
-        Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As XmlElement) As ZipNode
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As System.Xml.XmlElement) As ZipNode
             If currentElement Is Nothing Then Return Nothing
             Dim result As New ZipNode(provider)
             result.Name = GetString(currentElement, "name")
             result.NodeId = GetInteger(currentElement, "nodeId")
             result.NodeType = CType(GetInteger(currentElement, "nodeType"), Enums.NodeType)
-            For Each child As XmlNode In currentElement.ChildNodes
-                Dim childElement As XmlElement = TryCast(child, XmlElement)
+            For Each child As System.Xml.XmlNode In currentElement.ChildNodes
+                Dim childElement As System.Xml.XmlElement = TryCast(child, System.Xml.XmlElement)
                 If childElement IsNot Nothing AndAlso childElement.Name = GetType(ZipNode).Name Then result.Children.Add(FromXml(provider, childElement))
             Next
             Return result

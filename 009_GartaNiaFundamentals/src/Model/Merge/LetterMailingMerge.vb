@@ -397,16 +397,16 @@ Namespace Model.Merge
 
             ' Only the address that matches AddressType is filled in. The other one stays Nothing.
             ' An AddressType not listed here leaves both Nothing and the format string empty.
-            If entry.AddressType = AddressType.CompanyAddress Then
+            If entry.AddressType = Global.GartaNia.Fundamentals.Enums.AddressType.CompanyAddress Then
                 formattedCompanyAddress = entry.Address
                 ' With no AddressFormat, the format string stays empty.
                 If AddressFormat IsNot Nothing Then addressFormatString = OfficeInteractionBase.GetAddressFormatString(AddressFormat, AddressBook.AddressFormatBase.TemplateType.CompanyTemplate, formattedPersonAddress, formattedCompanyAddress, AllCountries)
 
-            ElseIf entry.AddressType = AddressType.PersonAddress Then
+            ElseIf entry.AddressType = Global.GartaNia.Fundamentals.Enums.AddressType.PersonAddress Then
                 formattedPersonAddress = entry.Address
                 If AddressFormat IsNot Nothing Then addressFormatString = OfficeInteractionBase.GetAddressFormatString(AddressFormat, AddressBook.AddressFormatBase.TemplateType.ContactTemplate, formattedPersonAddress, formattedCompanyAddress, AllCountries)
 
-            ElseIf entry.AddressType = AddressType.PrimaryPersonAddress Then
+            ElseIf entry.AddressType = Global.GartaNia.Fundamentals.Enums.AddressType.PrimaryPersonAddress Then
                 formattedPersonAddress = entry.Address
                 If AddressFormat IsNot Nothing Then addressFormatString = OfficeInteractionBase.GetAddressFormatString(AddressFormat, AddressBook.AddressFormatBase.TemplateType.ContactTemplate, formattedPersonAddress, formattedCompanyAddress, AllCountries)
 
@@ -414,7 +414,7 @@ Namespace Model.Merge
                 ' relation and address text.
                 If Not company Is Nothing Then person = company.PrimaryPerson
 
-            ElseIf entry.AddressType = AddressType.ParentCompanyAddress Then
+            ElseIf entry.AddressType = Global.GartaNia.Fundamentals.Enums.AddressType.ParentCompanyAddress Then
                 formattedCompanyAddress = entry.Address
                 If AddressFormat IsNot Nothing Then addressFormatString = OfficeInteractionBase.GetAddressFormatString(AddressFormat, AddressBook.AddressFormatBase.TemplateType.CompanyTemplate, formattedPersonAddress, formattedCompanyAddress, AllCountries)
 

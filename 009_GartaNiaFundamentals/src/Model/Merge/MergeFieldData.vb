@@ -437,6 +437,13 @@ Namespace Model.Merge
       End Get
     End Property
 
+    ''' <summary>The table of the part the field reads from: PartType under the name its callers use.</summary>
+    Public ReadOnly Property PartTableId() As Enums.TableId
+      Get
+        Return Me._PartType
+      End Get
+    End Property
+
     Public Sub SetPartType(ByVal value As Enums.TableId)
       Me._PartType = value
     End Sub

@@ -298,7 +298,7 @@ Partial Public Class OfficeInteraction
                 mergeFieldData.SetValue(String.Empty, MergeValueType.Text)
             End If
 
-            If mergeFieldData.PropertyType = PropertyType.Standard Then
+            If mergeFieldData.PropertyType = MicrosoftOfficeProperty.PropertyType.Standard Then
                 Me.AddStandartPropertyFieldData(mergeFieldData)
             Else
                 Me.AddPtropertyFieldData(mergeFieldData)

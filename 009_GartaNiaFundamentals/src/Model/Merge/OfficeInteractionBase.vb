@@ -597,7 +597,7 @@ Namespace Model.Merge
                                             ' and the outer handler then returns True with no
                                             ' value set.
                                             If CType(customNode.InnerText, Integer) > 0 Then
-                                                Dim listValue As Value = field.GetValueById(CType(customNode.InnerText, Integer))
+                                                Dim listValue As Model.MetaForms.Value = field.GetValueById(CType(customNode.InnerText, Integer))
                                                 If listValue IsNot Nothing Then
                                                     mergeFieldData.SetValue(Label.GetLabel(listValue.Text, Provider), MergeValueType.Unformatted)
                                                 Else
@@ -664,7 +664,7 @@ Namespace Model.Merge
                                             End Try
                                         ElseIf field.Type = BaseFieldType.ComboBox Then
                                             If Not String.IsNullOrEmpty(customNode.InnerText) Then
-                                                Dim listValue As Value = field.GetValueById(CType(customNode.InnerText, Integer))
+                                                Dim listValue As Model.MetaForms.Value = field.GetValueById(CType(customNode.InnerText, Integer))
                                                 If listValue IsNot Nothing Then
                                                     mergeFieldData.SetValue(Label.GetLabel(listValue.Text, Provider), MergeValueType.Unformatted)
                                                 Else
@@ -752,7 +752,7 @@ Namespace Model.Merge
                                                     Dim intItem As Integer
                                                     If Integer.TryParse(item, NumberStyles.Integer, CultureInfo.InvariantCulture, intItem) Then
                                                         If intItem > 0 Then
-                                                            Dim listValue As Value = field.GetValueById(intItem)
+                                                            Dim listValue As Model.MetaForms.Value = field.GetValueById(intItem)
                                                             If listValue IsNot Nothing Then
                                                                 result &= Label.GetLabel(listValue.Text, Provider) + ", "
                                                             End If

@@ -43,6 +43,23 @@ Namespace Model.MetaForms
 
 #Region "Properties"
         Public Property cpe As Integer
+
+        ''' <summary>The value's integer id: the number kept in cpe.</summary>
+        Public Property ValueId As Integer
+            Get
+                Return cpe
+            End Get
+            Set(value As Integer)
+                cpe = value
+            End Set
+        End Property
+
+        ''' <summary>The value's integer id, as ValueId.</summary>
+        Public ReadOnly Property IDValue As Integer
+            Get
+                Return cpe
+            End Get
+        End Property
         Public Property Text As String
         Public Property [Alias] As String
 

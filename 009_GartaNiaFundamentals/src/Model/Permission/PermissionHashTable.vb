@@ -72,7 +72,7 @@ Namespace Model.Permission
       Dim currentElement As XmlElement = parentElement.OwnerDocument.CreateElement("PermissionHashTable")
       parentElement.AppendChild(currentElement)
 
-      For Each item In Me
+      For Each item As KeyValuePair(Of Enums.Function, Boolean) In Me
         Dim itemXml = currentElement.OwnerDocument.CreateElement("PermissionHashTableItem")
         Dim keyXml = itemXml.OwnerDocument.CreateElement("Key")
         ' Keys are written as integers and values as True/False text, which CBool reads back.
@@ -111,7 +111,7 @@ Namespace Model.Permission
       Else
         Dim sb As New StringBuilder()
 
-        For Each Item In Me.Keys
+        For Each Item As Enums.Function In Me.Keys
           sb.AppendLine(String.Format("{0} - {1}", Item.ToString, Me(Item).ToString))
         Next
         Return sb.ToString

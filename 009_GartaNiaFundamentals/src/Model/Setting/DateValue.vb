@@ -17,6 +17,16 @@ Public Class DateValue
 
 	End Sub
 
+	''' <summary>The value at the level typeSetting names, as the default property gives it.</summary>
+	Public Property Item(typeSetting As TypeSetting) As Date
+		Get
+			Return Me.Value(typeSetting)
+		End Get
+		Set(value As Date)
+			Me.Value(typeSetting) = value
+		End Set
+	End Property
+
 	''' <summary>
 	''' Reads or writes a Date value for one of the levels
 	''' </summary><param name="typeSetting">the level for which the value is to be read or written</param><remarks></remarks>

@@ -121,19 +121,19 @@ Public Class GartaNiaObjectListValue(Of T As Class)
                         list = listValue
 
                     Case SettingEnum.Countries_AllCountries
-                        Dim Types As GartaNiaObjectList(Of Country) = Country.LoadAll(provider)
+                        Dim Types As GartaNiaObjectList(Of Global.GartaNia.Fundamentals.Model.AddressBook.Country) = Global.GartaNia.Fundamentals.Model.AddressBook.Country.LoadAll(provider)
                         ' A Nothing result is replaced by an empty list so that the Insert below
                         ' still works. The list then holds only the extra entry.
-                        If Types Is Nothing Then Types = New GartaNiaObjectList(Of Country)
+                        If Types Is Nothing Then Types = New GartaNiaObjectList(Of Global.GartaNia.Fundamentals.Model.AddressBook.Country)
 
                         ' An extra country with CountryId -1 is put at index 0, ahead of all
                         ' loaded countries.
-                        Dim dummyCountry As Country = Country.Create(provider)
+                        Dim dummyCountry As Global.GartaNia.Fundamentals.Model.AddressBook.Country = Global.GartaNia.Fundamentals.Model.AddressBook.Country.Create(provider)
                         dummyCountry.CountryId = -1
                         Types.Insert(0, dummyCountry)
 
                         Dim listValue As New GartaNiaObjectList(Of T)
-                        For Each f As Country In Types
+                        For Each f As Global.GartaNia.Fundamentals.Model.AddressBook.Country In Types
                             listValue.Add(TryCast(f, T))
                         Next
 
@@ -486,7 +486,7 @@ Public Class GartaNiaObjectListValue(Of T As Class)
                  SettingEnum.DocumentType_DocumentRegistration_CheckInDocumentTypeGUID, SettingEnum.DictatingSettings_DefaultTypeTemplate
                 itemsType = GetType(DocumentType)
             Case SettingEnum.Countries_AllCountries
-                itemsType = GetType(Country)
+                itemsType = GetType(Global.GartaNia.Fundamentals.Model.AddressBook.Country)
             Case SettingEnum.OrganizationalRole_GUID
                 itemsType = GetType(OrganizationalRole)
             Case SettingEnum.SendToExplorer_DocumentTypeGUID

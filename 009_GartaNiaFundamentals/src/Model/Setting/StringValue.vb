@@ -24,6 +24,23 @@ Namespace Model.Setting
       End Set
     End Property
 
+    ''' <summary>The value at the level typeSetting names, as the default property gives it.</summary>
+    Public Property Item(typeSetting As TypeSetting) As String
+      Get
+        Return Me.Value(typeSetting)
+      End Get
+      Set(value As String)
+        Me.Value(typeSetting) = value
+      End Set
+    End Property
+
+    ''' <summary>The administrator's value.</summary>
+    Public ReadOnly Property AdminValue As String
+      Get
+        Return Me.Value(TypeSetting.AdminSetting)
+      End Get
+    End Property
+
     Public Overrides Sub Reload()
       'do nothing
     End Sub

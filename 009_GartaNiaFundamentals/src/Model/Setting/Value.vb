@@ -1,4 +1,3 @@
-Imports System.Xml
 
 Namespace Model.Setting
     ''' <summary>
@@ -80,6 +79,37 @@ Namespace Model.Setting
             If typeSetting = TypeSetting.UserSetting Then Return _ValueUserString
             Return _ValueString
         End Function
+
+#End Region
+
+#Region " User value and diagnostics "
+
+        ''' <summary>The user's own value as stored (empty when the user set none).</summary>
+        Public ReadOnly Property UserSetting As String
+            Get
+                Return GetValueString(TypeSetting.UserSetting)
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' One line for diagnostics: the setting, the value type and both stored values.
+        ''' </summary>
+        Public Function GetDebugStringInfo() As String
+            Return String.Format("Setting 0 (1), 2: admin value ""3"", user value ""4""", _Setting, CInt(_Setting), Me.GetType().Name, _ValueString, _ValueUserString)
+        End Function
+
+        ''' <summary>
+        ''' Writes the values of the dictionary as the child element name of parentElement, in the
+        ''' form FromXmlToDictionary reads back. A Nothing dictionary writes nothing.
+        ''' </summary>
+        Public Shared Sub FromDictionaryToXml(ByVal parentElement As System.Xml.XmlElement, ByVal values As GartaNiaDictionary(Of SettingEnum, Value), ByVal name As String)
+            If parentElement Is Nothing OrElse values Is Nothing Then Return
+            Dim element As System.Xml.XmlElement = parentElement.OwnerDocument.CreateElement(name)
+            parentElement.AppendChild(element)
+            For Each item As Value In values.Values
+                If item IsNot Nothing Then item.ToXml(element)
+            Next
+        End Sub
 
 #End Region
 
@@ -213,8 +243,8 @@ Namespace Model.Setting
 
 #Region " Serialization "
 
-        Public Overrides Function ToXml(ByVal parentElement As XmlElement) As XmlElement
-            Dim element As XmlElement = parentElement.OwnerDocument.CreateElement(GetType(Value).Name)
+        Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+            Dim element As System.Xml.XmlElement = parentElement.OwnerDocument.CreateElement(GetType(Value).Name)
             parentElement.AppendChild(element)
             SetAttribute(element, "setting", CInt(_Setting))
             SetAttribute(element, "value", _ValueString)
@@ -223,7 +253,7 @@ Namespace Model.Setting
             Return element
         End Function
 
-        Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As XmlElement) As Value
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As System.Xml.XmlElement) As Value
             If currentElement Is Nothing Then Return Nothing
             Dim setting As SettingEnum = CType(GetInteger(currentElement, "setting"), SettingEnum)
             Dim result As Value = CreateValueNew(provider, setting, GetString(currentElement, "value"), GetString(currentElement, "userValue"))
@@ -234,12 +264,12 @@ Namespace Model.Setting
         ''' <summary>
         ''' Reads the values under the child element called name of parentElement, keyed by setting.
         ''' </summary>
-        Public Shared Function FromXmlToDictionary(ByVal provider As Provider, ByVal parentElement As XmlElement, ByVal name As String) As GartaNiaDictionary(Of SettingEnum, Value)
+        Public Shared Function FromXmlToDictionary(ByVal provider As Provider, ByVal parentElement As System.Xml.XmlElement, ByVal name As String) As GartaNiaDictionary(Of SettingEnum, Value)
             Dim result As New GartaNiaDictionary(Of SettingEnum, Value)
-            Dim element As XmlElement = TryCast(parentElement?.SelectSingleNode(name), XmlElement)
+            Dim element As System.Xml.XmlElement = TryCast(parentElement?.SelectSingleNode(name), System.Xml.XmlElement)
             If element Is Nothing Then Return result
-            For Each child As XmlNode In element.ChildNodes
-                Dim childElement As XmlElement = TryCast(child, XmlElement)
+            For Each child As System.Xml.XmlNode In element.ChildNodes
+                Dim childElement As System.Xml.XmlElement = TryCast(child, System.Xml.XmlElement)
                 If childElement Is Nothing Then Continue For
                 Dim item As Value = FromXml(provider, childElement)
                 If item IsNot Nothing Then result(item.Setting) = item

@@ -1,5 +1,3 @@
-Imports System.Xml
-Imports GartaNia.Fundamentals.Enums
 
 Namespace Model.Users
     ''' <summary>
@@ -7,7 +5,7 @@ Namespace Model.Users
     ''' access flags and the user's addresses, e-mail addresses and phones. Loading and saving go
     ''' through the provider's User part. Written from the user providers and the callers.
     ''' </summary>
-    Public Class User
+    Partial Public Class User
         Inherits GartaNiaObject
 
         Private _Addresses As GartaNiaObjectList(Of Address)
@@ -255,8 +253,8 @@ Namespace Model.Users
             If Provider Is Nothing OrElse UserId <= 0 Then Return
             Dim loaded As User = Provider.User.LoadById(UserId)
             If loaded Is Nothing Then Return
-            Dim doc As New XmlDocument()
-            Dim root As XmlElement = doc.CreateElement("object")
+            Dim doc As New System.Xml.XmlDocument()
+            Dim root As System.Xml.XmlElement = doc.CreateElement("object")
             doc.AppendChild(root)
             ReadFrom(Me, loaded.ToXml(root))
             _Addresses = loaded._Addresses
@@ -345,8 +343,8 @@ Namespace Model.Users
 
 #Region " Serialization "
 
-        Public Overrides Function ToXml(ByVal parentElement As XmlElement) As XmlElement
-            Dim element As XmlElement = parentElement.OwnerDocument.CreateElement(GetType(User).Name)
+        Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+            Dim element As System.Xml.XmlElement = parentElement.OwnerDocument.CreateElement(GetType(User).Name)
             parentElement.AppendChild(element)
             SetAttribute(element, "userId", UserId)
             SetAttribute(element, "userName", UserName)
@@ -401,7 +399,7 @@ Namespace Model.Users
             Return element
         End Function
 
-        Private Shared Sub ReadFrom(ByVal result As User, ByVal currentElement As XmlElement)
+        Private Shared Sub ReadFrom(ByVal result As User, ByVal currentElement As System.Xml.XmlElement)
             result.UserId = GetInteger(currentElement, "userId")
             result.UserName = GetString(currentElement, "userName")
             result.Account = GetString(currentElement, "account")
@@ -451,7 +449,7 @@ Namespace Model.Users
             result.Order = GetInteger(currentElement, "order")
         End Sub
 
-        Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As XmlElement) As User
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As System.Xml.XmlElement) As User
             If currentElement Is Nothing Then Throw New ArgumentNullException("currentElement")
             If currentElement.Name <> GetType(User).Name Then Throw New ArgumentException(String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", GetType(User).Name, currentElement.Name))
             Dim result As New User(provider)
@@ -462,13 +460,13 @@ Namespace Model.Users
             Return result
         End Function
 
-        Public Shared Function FromXml(ByVal provider As Provider, ByVal parentElement As XmlElement, ByVal name As String) As User
-            Dim element As XmlElement = TryCast(parentElement.SelectSingleNode(name), XmlElement)
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal parentElement As System.Xml.XmlElement, ByVal name As String) As User
+            Dim element As System.Xml.XmlElement = TryCast(parentElement.SelectSingleNode(name), System.Xml.XmlElement)
             If element Is Nothing Then Return Nothing
-            Return FromXml(provider, TryCast(element.FirstChild, XmlElement))
+            Return FromXml(provider, TryCast(element.FirstChild, System.Xml.XmlElement))
         End Function
 
-        Public Shared Function FromUserFriendlyXml(ByVal provider As Provider, ByVal currentElement As XmlElement, ByVal version As String) As User
+        Public Shared Function FromUserFriendlyXml(ByVal provider As Provider, ByVal currentElement As System.Xml.XmlElement, ByVal version As String) As User
             Return FromXml(provider, currentElement)
         End Function
 

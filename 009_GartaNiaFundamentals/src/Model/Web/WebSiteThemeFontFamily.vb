@@ -1,5 +1,3 @@
-Imports System.Xml
-Imports GartaNia.Fundamentals.Enums
 
 Namespace Model.Web
     ''' <summary>
@@ -32,8 +30,8 @@ Namespace Model.Web
             Return New WebSiteThemeFontFamily(provider)
         End Function
 
-        Public Overrides Function ToXml(ByVal parentElement As XmlElement) As XmlElement
-            Dim element As XmlElement = MyBase.ToXml(parentElement)
+        Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+            Dim element As System.Xml.XmlElement = MyBase.ToXml(parentElement)
             SetAttribute(element, "webSiteThemeFontFamilyId", WebSiteThemeFontFamilyId)
             SetAttribute(element, "fontFamily", FontFamily)
             SetAttribute(element, "name", Name)
@@ -46,7 +44,7 @@ Namespace Model.Web
             Return element
         End Function
 
-        Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As XmlElement) As WebSiteThemeFontFamily
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As System.Xml.XmlElement) As WebSiteThemeFontFamily
             If currentElement Is Nothing Then Throw New ArgumentNullException("currentElement")
             Dim result As New WebSiteThemeFontFamily(provider)
             result.WebSiteThemeFontFamilyId = GetInteger(currentElement, "webSiteThemeFontFamilyId")
@@ -61,13 +59,13 @@ Namespace Model.Web
             Return result
         End Function
 
-        Public Shared Function FromXml(ByVal provider As Provider, ByVal parentElement As XmlElement, ByVal name As String) As WebSiteThemeFontFamily
-            Dim element As XmlElement = TryCast(parentElement.SelectSingleNode(name), XmlElement)
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal parentElement As System.Xml.XmlElement, ByVal name As String) As WebSiteThemeFontFamily
+            Dim element As System.Xml.XmlElement = TryCast(parentElement.SelectSingleNode(name), System.Xml.XmlElement)
             If element Is Nothing Then Return Nothing
-            Return FromXml(provider, TryCast(element.FirstChild, XmlElement))
+            Return FromXml(provider, TryCast(element.FirstChild, System.Xml.XmlElement))
         End Function
 
-        Public Shared Function FromUserFriendlyXml(ByVal provider As Provider, ByVal currentElement As XmlElement, ByVal version As String) As WebSiteThemeFontFamily
+        Public Shared Function FromUserFriendlyXml(ByVal provider As Provider, ByVal currentElement As System.Xml.XmlElement, ByVal version As String) As WebSiteThemeFontFamily
             Return FromXml(provider, currentElement)
         End Function
 

@@ -1,5 +1,3 @@
-Imports System.Xml
-Imports GartaNia.Fundamentals.Enums
 
 Namespace Model.Web
     ''' <summary>
@@ -65,8 +63,8 @@ Namespace Model.Web
             Return New WebStyleSheetItem(provider)
         End Function
 
-        Public Overrides Function ToXml(ByVal parentElement As XmlElement) As XmlElement
-            Dim element As XmlElement = MyBase.ToXml(parentElement)
+        Public Overrides Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
+            Dim element As System.Xml.XmlElement = MyBase.ToXml(parentElement)
             SetAttribute(element, "webStyleSheetItemId", WebStyleSheetItemId)
             SetAttribute(element, "webStyleSheetId", WebStyleSheetId)
             SetAttribute(element, "type", CInt(Type))
@@ -112,7 +110,7 @@ Namespace Model.Web
             Return element
         End Function
 
-        Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As XmlElement) As WebStyleSheetItem
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As System.Xml.XmlElement) As WebStyleSheetItem
             If currentElement Is Nothing Then Throw New ArgumentNullException("currentElement")
             Dim result As New WebStyleSheetItem(provider)
             result.WebStyleSheetItemId = GetInteger(currentElement, "webStyleSheetItemId")
@@ -160,13 +158,13 @@ Namespace Model.Web
             Return result
         End Function
 
-        Public Shared Function FromXml(ByVal provider As Provider, ByVal parentElement As XmlElement, ByVal name As String) As WebStyleSheetItem
-            Dim element As XmlElement = TryCast(parentElement.SelectSingleNode(name), XmlElement)
+        Public Shared Function FromXml(ByVal provider As Provider, ByVal parentElement As System.Xml.XmlElement, ByVal name As String) As WebStyleSheetItem
+            Dim element As System.Xml.XmlElement = TryCast(parentElement.SelectSingleNode(name), System.Xml.XmlElement)
             If element Is Nothing Then Return Nothing
-            Return FromXml(provider, TryCast(element.FirstChild, XmlElement))
+            Return FromXml(provider, TryCast(element.FirstChild, System.Xml.XmlElement))
         End Function
 
-        Public Shared Function FromUserFriendlyXml(ByVal provider As Provider, ByVal currentElement As XmlElement, ByVal version As String) As WebStyleSheetItem
+        Public Shared Function FromUserFriendlyXml(ByVal provider As Provider, ByVal currentElement As System.Xml.XmlElement, ByVal version As String) As WebStyleSheetItem
             Return FromXml(provider, currentElement)
         End Function
 

@@ -39,7 +39,7 @@ Public Class FieldHashTable
     Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
         Dim currentElement As System.Xml.XmlElement = MyBase.ToXml(parentElement)
 
-        For Each item In Values
+        For Each item As Field In Values
             item.ToXml(currentElement)
         Next
 

@@ -5,6 +5,10 @@ Namespace Model.Providers.Database
     ''' </summary>
     Partial Public Class Configuration
 
+        Public Sub New(ByVal provider As Provider)
+            MyBase.New(provider)
+        End Sub
+
         Public Overrides Function LoadClientConfiguration() As String
             Throw New NotImplementedException("LoadClientConfiguration is not implemented in DatabaseProvider")
         End Function

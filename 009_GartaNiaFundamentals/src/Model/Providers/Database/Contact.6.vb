@@ -32,10 +32,10 @@ Namespace Model.Providers.Database
                     If item IsNot Nothing Then
                         FillProperties(item, dr)
                         If loadAllData Then
-                            Call item.Addresses()
-                            Call item.EmailAddresses()
-                            Call item.Phones()
-                            Call item.PartList()
+                            Dim loadedAddresses = item.Addresses ' read to load
+                            Dim loadedEmailAddresses = item.EmailAddresses ' read to load
+                            Dim loadedPhones = item.Phones ' read to load
+                            Dim loadedPartList = item.PartList ' read to load
                         End If
                         ' Conversation items are loaded for every contact, whether or not
                         ' loadAllData is set.
@@ -383,7 +383,7 @@ Namespace Model.Providers.Database
                 While dr.Read
                     Dim item As Model.AddressBook.Contact = New Model.AddressBook.Company(DatabaseProvider)
                     FillProperties(item, dr)
-                    Call item.Addresses()
+                    Dim loadedAddresses = item.Addresses ' read to load
                     result.Add(item)
                 End While
             Finally

@@ -205,7 +205,7 @@ Namespace Model.Providers.Database
         ''' department files.
         ''' </summary>
         Public Overrides Function LoadMyOpenFiles(ByVal numberOfFiles As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Nodes.NodeBase)
-            Dim objectList As New GartaNiaObjectList(Of Nodes.NodeBase)
+            Dim objectList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Nodes.NodeBase)
             Dim objectData As GartaNia.Fundamentals.Model.Nodes.File
             ' Starting at Nothing lets the Finally block skip Close when opening the reader throws
             ' before dr is assigned.
@@ -292,7 +292,7 @@ Namespace Model.Providers.Database
 
 #Region "Load Others Open Files"
         Public Overrides Function LoadOthersOpenFiles() As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Nodes.NodeBase)
-            Dim objectList As New GartaNiaObjectList(Of Nodes.NodeBase)
+            Dim objectList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Nodes.NodeBase)
             Dim objectData As GartaNia.Fundamentals.Model.Nodes.File
             Dim dr As File_LoadOthersOpenFiles = Nothing
 
@@ -373,7 +373,7 @@ Namespace Model.Providers.Database
         ''' none.
         ''' </summary>
         Public Overrides Function LoadFilesByOrganizationalUnit(groupId As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Nodes.NodeBase)
-            Dim objectList As New GartaNiaObjectList(Of Nodes.NodeBase)
+            Dim objectList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Nodes.NodeBase)
             Dim objectData As GartaNia.Fundamentals.Model.Nodes.File
             Dim dr As File_LoadFilesByOrganizationalUnit = Nothing
 
@@ -452,7 +452,7 @@ Namespace Model.Providers.Database
         ''' Lists up to the requested number of department files as tree nodes.
         ''' </summary>
         Public Overrides Function LoadDepartmentFiles(numberOfFiles As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Nodes.NodeBase)
-            Dim objectList As New GartaNiaObjectList(Of Nodes.NodeBase)
+            Dim objectList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Nodes.NodeBase)
             Dim objectData As GartaNia.Fundamentals.Model.Nodes.File
             Dim dr As File_LoadDepartmentFiles = Nothing
 

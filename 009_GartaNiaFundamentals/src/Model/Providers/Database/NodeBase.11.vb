@@ -353,7 +353,7 @@ Partial Public Class NodeBase
         tmpFavouriteVirtualNode.ParentNodeType = Enums.NodeType.VirtualNode
         tmpFavouriteVirtualNode.ToolTip = ""
 
-        Dim oFavouritFolders As GartaNiaObjectList(Of FavouriteFolder) = FavouriteFolder.LoadByUserId(DatabaseProvider, DatabaseProvider.UserId, False)
+        Dim oFavouritFolders As GartaNiaObjectList(Of Global.GartaNia.Fundamentals.Model.Favourites.FavouriteFolder) = Global.GartaNia.Fundamentals.Model.Favourites.FavouriteFolder.LoadByUserId(DatabaseProvider, DatabaseProvider.UserId, False)
         ' A Nothing or empty favourites list means the favourites node cannot be expanded.
         If oFavouritFolders IsNot Nothing AndAlso oFavouritFolders.Count > 0 Then
             tmpFavouriteVirtualNode.HasChildren = True

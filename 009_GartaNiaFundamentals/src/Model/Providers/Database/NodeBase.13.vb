@@ -376,20 +376,20 @@ Namespace Model.Providers.Database
 
                     Select Case currentNodeType
                         Case NodeType.Document
-                            currentNode = New Document(DatabaseProvider)
-                            Dim doc As GartaNia.Fundamentals.Model.Document = CType(currentNode, Document)
+                            currentNode = New GartaNia.Fundamentals.Model.Nodes.Document(DatabaseProvider)
+                            Dim doc As GartaNia.Fundamentals.Model.Nodes.Document = CType(currentNode, GartaNia.Fundamentals.Model.Nodes.Document)
                             doc.CheckedOutTo = dr.CheckedOutTo
                             doc.Extension = dr.Extension
                             doc.FileStatusId = dr.Status
                             doc.ParentFileIsLocked = dr.ParentFileIsLocked
                             doc.FileSize = dr.FileSize
                         Case NodeType.File
-                            currentNode = New File(DatabaseProvider)
-                            Dim fileNode As GartaNia.Fundamentals.Model.File = CType(currentNode, File)
+                            currentNode = New GartaNia.Fundamentals.Model.Nodes.File(DatabaseProvider)
+                            Dim fileNode As GartaNia.Fundamentals.Model.Nodes.File = CType(currentNode, GartaNia.Fundamentals.Model.Nodes.File)
                             fileNode.Status = dr.Status
                         Case NodeType.FileFolder
-                            currentNode = New FileFolder(DatabaseProvider)
-                            Dim fileFolderNode As GartaNia.Fundamentals.Model.FileFolder = CType(currentNode, FileFolder)
+                            currentNode = New GartaNia.Fundamentals.Model.Nodes.FileFolder(DatabaseProvider)
+                            Dim fileFolderNode As GartaNia.Fundamentals.Model.Nodes.FileFolder = CType(currentNode, GartaNia.Fundamentals.Model.Nodes.FileFolder)
                             fileFolderNode.FileId = dr.FileId
                             fileFolderNode.FileStatusId = dr.Status
                             fileFolderNode.ParentFileIsLocked = dr.ParentFileIsLocked

@@ -141,16 +141,16 @@ Namespace Model.Providers.Database
 
          ElseIf parentType = NodeType.ContactType Then
 
-            Dim records As GartaNiaObjectList(Of Contact) = Contact.LoadStandaloneContactsByContactTypeId(DatabaseProvider, TableId.Company, parentId, True, False, True, False, True)
+            Dim records As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.AddressBook.Contact) = Contact.LoadStandaloneContactsByContactTypeId(DatabaseProvider, TableId.Company, parentId, True, False, True, False, True)
 
-            For Each contactRecord As Contact In records
+            For Each contactRecord As GartaNia.Fundamentals.Model.AddressBook.Contact In records
                ' Only company records are kept, which is what makes the cast to Company below
                ' hold.
                If contactRecord.Type = NodeType.Company Then
                   ' A synchronized contact, one with a non-empty SynchronizeIdentifier, is listed
                   ' only when editing synchronized contacts is allowed.
                   If Contact_AllowEditSynchronizedSetting OrElse String.IsNullOrEmpty(contactRecord.SynchronizeIdentifier) Then
-                     Dim newItem As CompanyNode = CompanyNode.Create(DatabaseProvider, CType(contactRecord, Company))
+                     Dim newItem As CompanyNode = CompanyNode.Create(DatabaseProvider, CType(contactRecord, GartaNia.Fundamentals.Model.AddressBook.Company))
                      newItem.Parent = parentId
                      newItem.ParentNodeType = parentType
                      newItem.ToolTip = ""
@@ -387,29 +387,29 @@ Namespace Model.Providers.Database
             returnValue = Contact_Merge(parentId, parentType)
          ElseIf parentType = NodeType.ContactType Then
             'alle bedrijven..
-            Dim records As GartaNiaObjectList(Of Contact) = Contact.LoadStandaloneContactsByContactTypeId(DatabaseProvider, TableId.Company, parentId, True, True, False, False, True)
-            For Each contactRecord As Contact In records
+            Dim records As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.AddressBook.Contact) = Contact.LoadStandaloneContactsByContactTypeId(DatabaseProvider, TableId.Company, parentId, True, True, False, False, True)
+            For Each contactRecord As GartaNia.Fundamentals.Model.AddressBook.Contact In records
                If contactRecord.Type = NodeType.Company Then
                   If Contact_AllowEditSynchronizedSetting OrElse String.IsNullOrEmpty(contactRecord.SynchronizeIdentifier) Then
-                     Dim newItem As CompanyNode = CompanyNode.Create(DatabaseProvider, CType(contactRecord, Company))
+                     Dim newItem As CompanyNode = CompanyNode.Create(DatabaseProvider, CType(contactRecord, GartaNia.Fundamentals.Model.AddressBook.Company))
                      newItem.Parent = parentId
                      newItem.ParentNodeType = parentType
                      newItem.ToolTip = ""
                      ' A company expands only when it has contact persons, and expanding it leads
                      ' to the Company branch.
-                     newItem.HasChildren = (CType(contactRecord, Company).ContactPersonsCount > 0)
+                     newItem.HasChildren = (CType(contactRecord, GartaNia.Fundamentals.Model.AddressBook.Company).ContactPersonsCount > 0)
                      returnValue.Add(newItem)
                   End If
 
                End If
             Next
             'alle losse personen
-            Dim persons As GartaNiaObjectList(Of Contact) = Contact.LoadStandaloneContactsByContactTypeId(DatabaseProvider, TableId.Person, parentId, True, False, False, False, True)
-            For Each contactRecord As Contact In persons
+            Dim persons As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.AddressBook.Contact) = Contact.LoadStandaloneContactsByContactTypeId(DatabaseProvider, TableId.Person, parentId, True, False, False, False, True)
+            For Each contactRecord As GartaNia.Fundamentals.Model.AddressBook.Contact In persons
                ' Only person records are kept, so the cast to Person below holds.
                If contactRecord.Type = NodeType.Person Then
                   If Contact_AllowEditSynchronizedSetting OrElse String.IsNullOrEmpty(contactRecord.SynchronizeIdentifier) Then
-                     Dim newItem As PersonNode = PersonNode.Create(DatabaseProvider, CType(contactRecord, Person))
+                     Dim newItem As PersonNode = PersonNode.Create(DatabaseProvider, CType(contactRecord, GartaNia.Fundamentals.Model.AddressBook.Person))
                      newItem.Parent = parentId
                      newItem.ParentNodeType = parentType
                      newItem.ToolTip = ""
@@ -419,12 +419,12 @@ Namespace Model.Providers.Database
                End If
             Next
          ElseIf parentType = NodeType.Company Then
-            Dim records As GartaNiaObjectList(Of Contact) = Contact.LoadPersonsByCompanyId(DatabaseProvider, parentId)
-            For Each contactRecord As Contact In records
+            Dim records As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.AddressBook.Contact) = Contact.LoadPersonsByCompanyId(DatabaseProvider, parentId)
+            For Each contactRecord As GartaNia.Fundamentals.Model.AddressBook.Contact In records
                If contactRecord.Type = NodeType.Person Then
                   ' The same rule for synchronized contacts applies to persons inside a company.
                   If Contact_AllowEditSynchronizedSetting OrElse String.IsNullOrEmpty(contactRecord.SynchronizeIdentifier) Then
-                     Dim newItem As PersonNode = PersonNode.Create(DatabaseProvider, CType(contactRecord, Person))
+                     Dim newItem As PersonNode = PersonNode.Create(DatabaseProvider, CType(contactRecord, GartaNia.Fundamentals.Model.AddressBook.Person))
                      newItem.Parent = parentId
                      newItem.ParentNodeType = parentType
                      newItem.ToolTip = ""

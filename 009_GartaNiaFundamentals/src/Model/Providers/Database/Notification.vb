@@ -256,7 +256,7 @@ Namespace Model.Providers.Database
         .ReferenceAgendaItemId = dr.DocumentAgendaItemId
         ' When the row reports an agenda item, ReferenceDocument is loaded from recordId. The
         ' Documents branch below overwrites it and ReferenceAgendaItemId from its own load.
-        If .ReferenceAgendaItemId > 0 Then .ReferenceDocument = Me.Provider.Document.LoadById(dr.recordId, False)
+        If .ReferenceAgendaItemId > 0 Then .ReferenceDocument(False) = Me.Provider.Document.LoadById(dr.recordId, False)
         Select Case dr.tableId
           Case Enums.TableId.Files
             ' A missing file leaves title, number and image as they were; only ReferenceId is set.
@@ -277,7 +277,7 @@ Namespace Model.Providers.Database
               .ReferenceLink = document.Link
               .ReferenceLinkType = document.LinkType
               .ReferenceAgendaItemId = document.AgendaItemId
-              .ReferenceDocument = document
+              .ReferenceDocument(False) = document
             End If
             .ReferenceId = dr.recordId
           ' Rows not linked to a file or document get an empty title and number, image 0 and
@@ -385,7 +385,7 @@ Namespace Model.Providers.Database
             result.ReferenceLink = document.Link
             result.ReferenceLinkType = document.LinkType
             result.ReferenceAgendaItemId = document.AgendaItemId
-            result.ReferenceDocument = document
+            result.ReferenceDocument(False) = document
             result.ReferenceCertifiedBySigning = document.CertifiedBySigning()
           End If
           result.ReferenceId = dr.recordId
@@ -687,7 +687,7 @@ Namespace Model.Providers.Database
             result.ReferenceAgendaItemId = document.AgendaItemId
             ' ReferenceDocument is attached only when the document has an agenda item; otherwise
             ' it stays as it was.
-            If result.ReferenceAgendaItemId > 0 Then result.ReferenceDocument = document
+            If result.ReferenceAgendaItemId > 0 Then result.ReferenceDocument(False) = document
           End If
           result.ReferenceId = dr.recordId
         Case Else

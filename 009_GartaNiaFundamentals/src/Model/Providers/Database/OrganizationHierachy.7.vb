@@ -162,7 +162,7 @@ Namespace Model.Providers.Database
                     ' Ha a szlje egy FavoriteFolder, akkor a parent id-ja az, ami elrhet a FavoriteTreben, gy a benne lv elemek is szrhetk pl. savedsearches
                     returnList.AddRange(LoadFavouriteFoldesByParent(parentId))
 
-                    Dim favoriteFolder = FavouriteFolder.LoadById(DatabaseProvider, parentId)
+                    Dim favoriteFolder = Global.GartaNia.Fundamentals.Model.HierachyItems.Organization.FavouriteFolder.LoadById(DatabaseProvider, parentId)
 
                     ' Inside a favourite folder, contacts are appended before the other kinds,
                     ' unlike the favourite root, where they come last but one. Saved searches are

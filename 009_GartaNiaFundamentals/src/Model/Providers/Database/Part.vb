@@ -306,7 +306,7 @@ Namespace Model.Providers.Database
                             If virtualCompanyPart.IsVirtualPart Then
                                 ' populate the contact object from the virtual part in order for the primary company to have email addresses and phone lists,
                                 'so that functions such as 'CopyPartEmailsToPerson' can access this info
-                                Dim virtualCompanyContact As AddressBook.Contact = virtualCompanyPart(False)
+                                Dim virtualCompanyContact As GartaNia.Fundamentals.Model.AddressBook.Contact = virtualCompanyPart(False)
                                 ' Lists are loaded only when still Nothing, so lists already
                                 ' present on the contact are kept.
                                 If virtualCompanyContact IsNot Nothing Then
@@ -1013,7 +1013,7 @@ Namespace Model.Providers.Database
                 ' Form data parts are saved without any log entry.
                 SaveList(formData.FormDataId, Enums.TableId.FormData, formData.Parts(False), skipPickesNotPresentInNewParts:=False)
             ElseIf TypeOf [object] Is AddressBook.Contact Then
-                Dim contact As AddressBook.Contact = CType([object], AddressBook.Contact)
+                Dim contact As GartaNia.Fundamentals.Model.AddressBook.Contact = CType([object], GartaNia.Fundamentals.Model.AddressBook.Contact)
                 Dim parentParts = DatabaseProvider.Part.LoadByParent(recordId:=contact.ContactId, tableId:=Enums.TableId.Contact, loadAllData:=False, loadContactData:=False)
                 Dim entryData = GetDifferencesFromPartsPickers(parentParts, contact.Parts(False), String.Empty, 0)
                 LogPartChanges(entryData, entryDataId, contact.ContactId, Enums.TableId.Contact, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.EditProperties, logEntryId, userId)

@@ -255,7 +255,7 @@ Namespace Model.Providers.Database
                 End If
             End If
             'Conversation
-            ConversationV2.Conversation.SaveListForObject(DatabaseProvider, user.UserId, TableId.Users, user.ConversationItems, propertyChangeEntryId, propertyChangeEntryDataId)
+            GartaNia.Fundamentals.Model.ConversationV2.Conversation.SaveListForObject(DatabaseProvider, user.UserId, TableId.Users, user.ConversationItems, propertyChangeEntryId, propertyChangeEntryDataId)
 
             Try
                 ' The log call runs on any validation failure, and also when the language before

@@ -81,13 +81,13 @@ Namespace Model.Providers.Database
                         Case NodeType.OUFolder
                             history = OUFolder.Create(DatabaseProvider)
                         Case NodeType.File
-                            history = System.IO.File.Create(DatabaseProvider)
+                            history = GartaNia.Fundamentals.Model.Nodes.File.Create(DatabaseProvider)
                             ' File-specific flags are filled only for file rows; the other kinds
                             ' never set them here.
-                            CType(history, File).Locked = dataReader.Locked
-                            CType(history, File).HasWebPage = dataReader.HasWebPage
-                            CType(history, File).FileTypeId = dataReader.FileTypeId
-                            CType(history, File).Status = dataReader.FileStatus
+                            CType(history, GartaNia.Fundamentals.Model.Nodes.File).Locked = dataReader.Locked
+                            CType(history, GartaNia.Fundamentals.Model.Nodes.File).HasWebPage = dataReader.HasWebPage
+                            CType(history, GartaNia.Fundamentals.Model.Nodes.File).FileTypeId = dataReader.FileTypeId
+                            CType(history, GartaNia.Fundamentals.Model.Nodes.File).Status = dataReader.FileStatus
                         Case NodeType.FileFolder
                             history = GartaNia.Fundamentals.Model.Nodes.FileFolder.Create(DatabaseProvider)
                             CType(history, GartaNia.Fundamentals.Model.Nodes.FileFolder).FileId = dataReader.FileId

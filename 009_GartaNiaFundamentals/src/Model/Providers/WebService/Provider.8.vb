@@ -30,18 +30,18 @@ Namespace Model.Providers.WebService
 		Private _ComposePdfOutputTab As ComposePdfOutputTab
 		Private _ZipNode As GeneralZIP.ZipNode
 
-		Private _Envelope As GartaNia.Fundamentals.Model.Signing.Envelope
-		Private _EnvelopeDocument As GartaNia.Fundamentals.Model.Signing.EnvelopeDocument
-		Private _Signer As GartaNia.Fundamentals.Model.Signing.Signer
-		Private _SignerRoleType As GartaNia.Fundamentals.Model.Signing.SignerRoleType
-		Private _SignerRole As GartaNia.Fundamentals.Model.Signing.SignerRole
-		Private _SigningMessage As GartaNia.Fundamentals.Model.Signing.SigningMessage
+		Private _Envelope As Providers.Signing.Envelope
+		Private _EnvelopeDocument As Providers.Signing.EnvelopeDocument
+		Private _Signer As Providers.Signing.Signer
+		Private _SignerRoleType As Providers.Signing.SignerRoleType
+		Private _SignerRole As Providers.Signing.SignerRole
+		Private _SigningMessage As Providers.Signing.SigningMessage
 
-		Private _APIApplication As GartaNia.Fundamentals.Model.API.APIApplication
-		Private _APIUser As GartaNia.Fundamentals.Model.API.APIUser
+		Private _APIApplication As Providers.API.APIApplication
+		Private _APIUser As Providers.API.APIUser
 
-		Private _WebHook As GartaNia.Fundamentals.Model.WebHook.WebHook
-		Private _WebHookEvent As GartaNia.Fundamentals.Model.WebHook.WebHookEvent
+		Private _WebHook As Providers.WebHook.WebHook
+		Private _WebHookEvent As Providers.WebHook.WebHookEvent
 		Private _PublishedToOneDriveItem As Webservice.OneDrive.PublishedToOneDriveItem
 
 #Region "Properties from base"

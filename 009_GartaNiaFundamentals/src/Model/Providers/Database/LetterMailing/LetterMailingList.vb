@@ -406,9 +406,9 @@ Namespace Model.Providers.Database.LetterMailing
 
             ' The contacts are reloaded from the list. This picks up everyone on the list at this
             ' moment, filtered by the same ItemsType that was sent to the stored procedure.
-            Dim contacts As GartaNiaObjectList(Of Contact) = LoadContacts(letterMailingListId, setPropertiesType)
+            Dim contacts As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.AddressBook.Contact) = LoadContacts(letterMailingListId, setPropertiesType)
             If contacts Is Nothing OrElse contacts.Count = 0 Then Return
-            For Each contact As Contact In contacts
+            For Each contact As GartaNia.Fundamentals.Model.AddressBook.Contact In contacts
                 UpdateParts(contact, changedParts)
             Next
         End Sub
@@ -419,7 +419,7 @@ Namespace Model.Providers.Database.LetterMailing
         ''' that field on the contact and adds nothing. For example, with keys {5: [], 7: [a, b]}, a
         ''' contact loses all its parts for fields 5 and 7 and gains copies of a and b.
         ''' </summary>
-        Private Sub UpdateParts(contact As Contact, changedParts As GartaNiaDictionary(Of Integer, GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Part.Part)))
+        Private Sub UpdateParts(contact As GartaNia.Fundamentals.Model.AddressBook.Contact, changedParts As GartaNiaDictionary(Of Integer, GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Part.Part)))
             'We have to avoid getting partnames etc. so we cannot use the parts from LoadAllPersons and LoadAllCompanies
             For Each part As GartaNia.Fundamentals.Model.Part.Part In contact.Parts(False)
                 ' Every part with a matching FormFieldId is deleted, not just the first one. A
@@ -448,23 +448,23 @@ Namespace Model.Providers.Database.LetterMailing
         ''' This never returns Nothing. When nothing matches it returns an empty list.
         ''' </summary>
         Private Function LoadContacts(letterMailingListId As Integer, loadType As Model.LetterMailing.LetterMailingList.ItemsType) _
-            As GartaNiaObjectList(Of Contact)
-            Dim objectList As New GartaNiaObjectList(Of Contact)
+            As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.AddressBook.Contact)
+            Dim objectList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.AddressBook.Contact)
             ' OnlyCompanies and OnlyPersons use the type-specific loaders, and any other ItemsType
             ' value falls through to all contacts. The type-specific loaders also fetch parts, and
             ' the person loader also fetches phones and email addresses for each row. That is more
             ' work than UpdateParts needs.
             If loadType = Model.LetterMailing.LetterMailingList.ItemsType.OnlyCompanies Then
-                Dim companies As GartaNiaObjectList(Of Company) = LoadAllCompanies(letterMailingListId)
+                Dim companies As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.AddressBook.Company) = LoadAllCompanies(letterMailingListId)
                 If companies IsNot Nothing AndAlso companies.Count > 0 Then
-                    For Each company As Contact In companies
+                    For Each company As GartaNia.Fundamentals.Model.AddressBook.Contact In companies
                         objectList.Add(company)
                     Next
                 End If
             ElseIf loadType = Model.LetterMailing.LetterMailingList.ItemsType.OnlyPersons Then
-                Dim persons As GartaNiaObjectList(Of Person) = LoadAllPersons(letterMailingListId)
+                Dim persons As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.AddressBook.Person) = LoadAllPersons(letterMailingListId)
                 If persons IsNot Nothing AndAlso persons.Count > 0 Then
-                    For Each person As Contact In persons
+                    For Each person As GartaNia.Fundamentals.Model.AddressBook.Contact In persons
                         objectList.Add(person)
                     Next
                 End If
@@ -472,7 +472,7 @@ Namespace Model.Providers.Database.LetterMailing
                 ' LoadAllContacts builds its own list. That list replaces the empty one created
                 ' above instead of being merged into it.
                 objectList = LoadAllContacts(letterMailingListId)
-                If objectList Is Nothing Then objectList = New GartaNiaObjectList(Of Contact)
+                If objectList Is Nothing Then objectList = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.AddressBook.Contact)
             End If
             Return objectList
         End Function
@@ -484,13 +484,13 @@ Namespace Model.Providers.Database.LetterMailing
         ''' This returns an empty list when the mailing list has no persons. Each person comes with
         ''' parts, phones and email addresses.
         ''' </summary>
-        Public Overrides Function LoadAllPersons(letterMailingListId As Integer) As GartaNiaObjectList(Of Person)
-            Dim objectList As New GartaNiaObjectList(Of Person)
+        Public Overrides Function LoadAllPersons(letterMailingListId As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.AddressBook.Person)
+            Dim objectList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.AddressBook.Person)
             Dim dr As LetterMailingList_LoadAllPersons
             Try
                 dr = New LetterMailingList_LoadAllPersons(LetterMailingList_LoadAllPersons_DR(letterMailingListId))
                 While dr.Read()
-                    Dim objectData As New Person(Provider)
+                    Dim objectData As New GartaNia.Fundamentals.Model.AddressBook.Person(Provider)
                     FillProperties(objectData, dr)
                     objectList.Add(objectData)
                 End While
@@ -504,7 +504,7 @@ Namespace Model.Providers.Database.LetterMailing
         ''' FirstName, LastName and Position are person-only fields that the company loader does not
         ''' copy.
         ''' </summary>
-        Private Sub FillProperties(ByVal objectData As Person, ByVal dr As LetterMailingList_LoadAllPersons)
+        Private Sub FillProperties(ByVal objectData As GartaNia.Fundamentals.Model.AddressBook.Person, ByVal dr As LetterMailingList_LoadAllPersons)
             objectData.ContactId = dr.ContactId
             objectData.DisplayName = dr.DisplayName
             objectData.UrlAddress = dr.UrlAddress
@@ -726,13 +726,13 @@ Namespace Model.Providers.Database.LetterMailing
         ''' <summary>
         ''' This returns an empty list when the mailing list has no companies.
         ''' </summary>
-        Public Overrides Function LoadAllCompanies(letterMailingListId As Integer) As GartaNiaObjectList(Of Company)
-            Dim objectList As New GartaNiaObjectList(Of Company)
+        Public Overrides Function LoadAllCompanies(letterMailingListId As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.AddressBook.Company)
+            Dim objectList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.AddressBook.Company)
             Dim dr As LetterMailingList_LoadAllCompanies
             Try
                 dr = New LetterMailingList_LoadAllCompanies(LetterMailingList_LoadAllCompanies_DR(letterMailingListId))
                 While dr.Read()
-                    Dim objectData As New Company(Provider)
+                    Dim objectData As New GartaNia.Fundamentals.Model.AddressBook.Company(Provider)
                     FillProperties(objectData, dr)
                     objectList.Add(objectData)
                 End While
@@ -742,7 +742,7 @@ Namespace Model.Providers.Database.LetterMailing
             Return objectList
         End Function
 
-        Private Sub FillProperties(ByVal objectData As Company, ByVal dr As LetterMailingList_LoadAllCompanies)
+        Private Sub FillProperties(ByVal objectData As GartaNia.Fundamentals.Model.AddressBook.Company, ByVal dr As LetterMailingList_LoadAllCompanies)
             objectData.ContactId = dr.ContactId
             objectData.DisplayName = dr.DisplayName
             objectData.UrlAddress = dr.UrlAddress
@@ -951,18 +951,18 @@ Namespace Model.Providers.Database.LetterMailing
         ''' This returns both persons and companies in the order the procedure yields them.
         ''' </summary>
         Public Overrides Function LoadAllContacts(letterMailingListId As Integer, Optional loadCompanyName As Boolean = False) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.AddressBook.Contact)
-            Dim objectList As New GartaNiaObjectList(Of Contact)
+            Dim objectList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.AddressBook.Contact)
             Dim dr As LetterMailingList_LoadAllContacts
             Try
                 dr = New LetterMailingList_LoadAllContacts(LetterMailingList_LoadAllContacts_DR(letterMailingListId))
                 While dr.Read()
-                    Dim objectData As Contact
+                    Dim objectData As GartaNia.Fundamentals.Model.AddressBook.Contact
                     ' The TableId column decides the concrete type. Any value other than
                     ' TableId.Company produces a Person.
                     If dr.TableId = TableId.Company Then
-                        objectData = New Company(Provider)
+                        objectData = New GartaNia.Fundamentals.Model.AddressBook.Company(Provider)
                     Else
-                        objectData = New Person(Provider)
+                        objectData = New GartaNia.Fundamentals.Model.AddressBook.Person(Provider)
                     End If
                     FillProperties(objectData, dr)
                     ' This checks TableId.Person rather than "not Company". A row with some other
@@ -985,7 +985,7 @@ Namespace Model.Providers.Database.LetterMailing
         ''' The shared contact fields are filled first, and then the type-specific id, CPR or CVR,
         ''' is set according to the runtime type.
         ''' </summary>
-        Private Sub FillProperties(ByVal objectData As Contact, ByVal dr As LetterMailingList_LoadAllContacts)
+        Private Sub FillProperties(ByVal objectData As GartaNia.Fundamentals.Model.AddressBook.Contact, ByVal dr As LetterMailingList_LoadAllContacts)
             objectData.ContactId = dr.ContactId
             objectData.DisplayName = dr.DisplayName
             objectData.UrlAddress = dr.UrlAddress

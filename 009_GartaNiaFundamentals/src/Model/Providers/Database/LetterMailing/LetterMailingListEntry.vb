@@ -145,18 +145,18 @@ Namespace Model.Providers.Database.LetterMailing
           ' Contacts from tblAdrContacts are treated as companies. The primary person is reloaded
           ' so FillAddress sees that person's current address.
           If .Contact.TableId = TableId.tblAdrContacts Then
-            DirectCast(.Contact, Company).PrimaryPerson.Reload()
+            DirectCast(.Contact, GartaNia.Fundamentals.Model.AddressBook.Company).PrimaryPerson.Reload()
           Else
             ' Every contact that is not from tblAdrContacts is cast to Person, so any other
             ' contact type throws InvalidCastException here.
-            If Not DirectCast(.Contact, Person).PrimaryCompanyIsLoaded Then
-              Dim parentCompany As Contact = DatabaseProvider.Contact.LoadPrimaryCompanyByPersonId(.Contact.ContactId, False)
+            If Not DirectCast(.Contact, GartaNia.Fundamentals.Model.AddressBook.Person).PrimaryCompanyIsLoaded Then
+              Dim parentCompany As GartaNia.Fundamentals.Model.AddressBook.Contact = DatabaseProvider.Contact.LoadPrimaryCompanyByPersonId(.Contact.ContactId, False)
               If parentCompany IsNot Nothing Then
-                DirectCast(.Contact, Person).PrimaryCompany = CType(parentCompany, Company)
+                DirectCast(.Contact, GartaNia.Fundamentals.Model.AddressBook.Person).PrimaryCompany = CType(parentCompany, GartaNia.Fundamentals.Model.AddressBook.Company)
               Else
                 ' When no parent company is found, a company from Company.Create is assigned so
                 ' that PrimaryCompany is not left unset.
-                DirectCast(.Contact, Person).PrimaryCompany = Company.Create(DatabaseProvider)
+                DirectCast(.Contact, GartaNia.Fundamentals.Model.AddressBook.Person).PrimaryCompany = Company.Create(DatabaseProvider)
               End If
             End If
           End If
@@ -411,18 +411,18 @@ Namespace Model.Providers.Database.LetterMailing
               letterMailingListEntry.AddressType = Global.GartaNia.Fundamentals.Enums.AddressType.CompanyAddress
               letterMailingListEntry.Address = letterMailingListEntry.Contact.PrimaryAddress
             Else
-              If DirectCast(letterMailingListEntry.Contact, Company).HasPrimaryPerson Then
-                If DirectCast(letterMailingListEntry.Contact, Company).PrimaryPerson.HasPrimaryAddress Then
+              If DirectCast(letterMailingListEntry.Contact, GartaNia.Fundamentals.Model.AddressBook.Company).HasPrimaryPerson Then
+                If DirectCast(letterMailingListEntry.Contact, GartaNia.Fundamentals.Model.AddressBook.Company).PrimaryPerson.HasPrimaryAddress Then
                   letterMailingListEntry.AddressType = Global.GartaNia.Fundamentals.Enums.AddressType.PrimaryPersonAddress
-                  letterMailingListEntry.Address = DirectCast(letterMailingListEntry.Contact, Company).PrimaryPerson.PrimaryAddress
+                  letterMailingListEntry.Address = DirectCast(letterMailingListEntry.Contact, GartaNia.Fundamentals.Model.AddressBook.Company).PrimaryPerson.PrimaryAddress
                 End If
               End If
             End If
           Else
-            If DirectCast(letterMailingListEntry.Contact, Person).HasPrimaryCompany AndAlso _
-               DirectCast(letterMailingListEntry.Contact, Person).PrimaryCompany.HasPrimaryAddress Then
+            If DirectCast(letterMailingListEntry.Contact, GartaNia.Fundamentals.Model.AddressBook.Person).HasPrimaryCompany AndAlso _
+               DirectCast(letterMailingListEntry.Contact, GartaNia.Fundamentals.Model.AddressBook.Person).PrimaryCompany.HasPrimaryAddress Then
               letterMailingListEntry.AddressType = Global.GartaNia.Fundamentals.Enums.AddressType.ParentCompanyAddress
-              letterMailingListEntry.Address = DirectCast(letterMailingListEntry.Contact, Person).PrimaryCompany.PrimaryAddress
+              letterMailingListEntry.Address = DirectCast(letterMailingListEntry.Contact, GartaNia.Fundamentals.Model.AddressBook.Person).PrimaryCompany.PrimaryAddress
             ElseIf letterMailingListEntry.Contact.HasPrimaryAddress Then
               letterMailingListEntry.AddressType = Global.GartaNia.Fundamentals.Enums.AddressType.PersonAddress
               letterMailingListEntry.Address = letterMailingListEntry.Contact.PrimaryAddress
@@ -440,10 +440,10 @@ Namespace Model.Providers.Database.LetterMailing
             ' A person with a primary company uses only that company's address. For example, a
             ' person who has an address, but whose company has none, ends as Unknown here, while
             ' under CompanyContact the same person gets PersonAddress.
-            If DirectCast(letterMailingListEntry.Contact, Person).HasPrimaryCompany Then
-              If DirectCast(letterMailingListEntry.Contact, Person).PrimaryCompany.HasPrimaryAddress Then
+            If DirectCast(letterMailingListEntry.Contact, GartaNia.Fundamentals.Model.AddressBook.Person).HasPrimaryCompany Then
+              If DirectCast(letterMailingListEntry.Contact, GartaNia.Fundamentals.Model.AddressBook.Person).PrimaryCompany.HasPrimaryAddress Then
                 letterMailingListEntry.AddressType = Global.GartaNia.Fundamentals.Enums.AddressType.ParentCompanyAddress
-                letterMailingListEntry.Address = DirectCast(letterMailingListEntry.Contact, Person).PrimaryCompany.PrimaryAddress
+                letterMailingListEntry.Address = DirectCast(letterMailingListEntry.Contact, GartaNia.Fundamentals.Model.AddressBook.Person).PrimaryCompany.PrimaryAddress
               End If
             Else
               If letterMailingListEntry.Contact.HasPrimaryAddress Then
@@ -458,10 +458,10 @@ Namespace Model.Providers.Database.LetterMailing
           If letterMailingListEntry.Contact.TableId = TableId.tblAdrContacts Then ' Company contact
             ' A company with a primary person uses only that person's address. The company's own
             ' address is used only when there is no primary person.
-            If DirectCast(letterMailingListEntry.Contact, Company).HasPrimaryPerson Then
-              If DirectCast(letterMailingListEntry.Contact, Company).PrimaryPerson.HasPrimaryAddress Then
+            If DirectCast(letterMailingListEntry.Contact, GartaNia.Fundamentals.Model.AddressBook.Company).HasPrimaryPerson Then
+              If DirectCast(letterMailingListEntry.Contact, GartaNia.Fundamentals.Model.AddressBook.Company).PrimaryPerson.HasPrimaryAddress Then
                 letterMailingListEntry.AddressType = Global.GartaNia.Fundamentals.Enums.AddressType.PrimaryPersonAddress
-                letterMailingListEntry.Address = DirectCast(letterMailingListEntry.Contact, Company).PrimaryPerson.PrimaryAddress
+                letterMailingListEntry.Address = DirectCast(letterMailingListEntry.Contact, GartaNia.Fundamentals.Model.AddressBook.Company).PrimaryPerson.PrimaryAddress
               End If
             Else
               If letterMailingListEntry.Contact.HasPrimaryAddress Then
@@ -474,10 +474,10 @@ Namespace Model.Providers.Database.LetterMailing
               letterMailingListEntry.AddressType = Global.GartaNia.Fundamentals.Enums.AddressType.PersonAddress
               letterMailingListEntry.Address = letterMailingListEntry.Contact.PrimaryAddress
             Else
-              If DirectCast(letterMailingListEntry.Contact, Person).HasPrimaryCompany Then
-                If DirectCast(letterMailingListEntry.Contact, Person).PrimaryCompany.HasPrimaryAddress Then
+              If DirectCast(letterMailingListEntry.Contact, GartaNia.Fundamentals.Model.AddressBook.Person).HasPrimaryCompany Then
+                If DirectCast(letterMailingListEntry.Contact, GartaNia.Fundamentals.Model.AddressBook.Person).PrimaryCompany.HasPrimaryAddress Then
                   letterMailingListEntry.AddressType = Global.GartaNia.Fundamentals.Enums.AddressType.ParentCompanyAddress
-                  letterMailingListEntry.Address = DirectCast(letterMailingListEntry.Contact, Person).PrimaryCompany.PrimaryAddress
+                  letterMailingListEntry.Address = DirectCast(letterMailingListEntry.Contact, GartaNia.Fundamentals.Model.AddressBook.Person).PrimaryCompany.PrimaryAddress
                 End If
               End If
             End If

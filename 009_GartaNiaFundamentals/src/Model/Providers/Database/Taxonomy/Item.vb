@@ -455,7 +455,7 @@ Namespace Model.Providers.Database.Taxonomy
 
       If TypeOf [object] Is GartaNia.Fundamentals.Model.Document Then
 
-        Dim doc As GartaNia.Fundamentals.Model.Document = CType([object], Document)
+        Dim doc As GartaNia.Fundamentals.Model.Document = CType([object], GartaNia.Fundamentals.Model.Document)
         ' The stored selection is read before anything is written. It then serves both as the
         ' "before" value in the log and as the list to prune below.
         Dim currItemList As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.HierachyItems.Taxonomy.Item) = DatabaseProvider.Item.LoadSelection(TableId.DOCUMENT, doc.Id)
@@ -487,7 +487,7 @@ Namespace Model.Providers.Database.Taxonomy
 
       ElseIf TypeOf [object] Is GartaNia.Fundamentals.Model.File Then
 
-        Dim fileObject As GartaNia.Fundamentals.Model.File = CType([object], File)
+        Dim fileObject As GartaNia.Fundamentals.Model.File = CType([object], GartaNia.Fundamentals.Model.File)
         Dim currItemList As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.HierachyItems.Taxonomy.Item) = DatabaseProvider.Item.LoadSelection(TableId.FILE, fileObject.Id)
 
         'Get the different-string

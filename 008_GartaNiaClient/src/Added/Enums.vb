@@ -1,0 +1,54 @@
+' Small types of the main window, written from their uses in this part.
+Namespace UserInterface.Forms
+
+    ''' <summary>
+    ''' The ribbon tab that is selected in the main window or the meta-form designer.
+    ''' </summary>
+    Public Enum RibbonTabEnumItem
+        Unknown
+        NotDefined
+        OrganisationTab
+        OUTabItem
+        AddressBookRibbonTabItem
+        JournalRibbonTabItem
+        SearchTabItem
+        TaskTabItem
+        MediaTabItem
+        MailListTabItem
+        ExternalPublishTabItem
+        RecycleBinRibbonTabItem
+        AgendaTabItem
+        SigningTabItem
+        OneDriveTabItem
+        DigitalPostTabItem
+        StartUpTabItem
+        FieldDesignRibbonTabItem
+        FormDesignRibbonTabItem
+    End Enum
+
+End Namespace
+
+Namespace UserInterface.Contact
+
+    ''' <summary>
+    ''' Which part of the address book explorer had the focus when its selection was taken.
+    ''' </summary>
+    Public Class ExplorerSelectionInfo
+
+        Public Enum TypeOfFocus
+            None
+            MainGrid
+            LeftList
+            Parents
+            ContactTree
+            ContactTreeLostFocus
+            ContactGroupExplorer
+            RelatedProjectTree
+            SearchExplorer
+        End Enum
+
+        Public Property FocusedControl As TypeOfFocus = TypeOfFocus.None
+
+    End Class
+
+End Namespace

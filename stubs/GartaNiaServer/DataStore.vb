@@ -1,0 +1,176 @@
+' Stands in for the SQL Server database of the GartaNia application server: one small XML file
+' that holds the users (each with the salt and scrypt hash of its password), the setting values,
+' the nodes of the organisation tree (organisational units, their folders, files and documents,
+' written in the element form the client's NodeBase.FromXml reads), and further records by
+' element name (document versions, file types, labels ...). What the client saves is written back
+' to the same file.
+Imports System.IO
+Imports System.Text
+Imports Org.BouncyCastle.Crypto.Generators
+
+Public Class DataStore
+
+    ' scrypt cost parameters of the stored password hashes.
+    Private Const SCRYPT_N As Integer = 16384
+    Private Const SCRYPT_R As Integer = 8
+    Private Const SCRYPT_P As Integer = 1
+    Private Const HASH_LENGTH As Integer = 32
+
+    Private _Document As XDocument
+    Public ReadOnly Property FileName As String
+
+    Private Sub New(ByVal fileName As String)
+        Me.FileName = fileName
+    End Sub
+
+    Public Shared Function Load(ByVal fileName As String) As DataStore
+        Dim result As New DataStore(fileName)
+        result._Document = XDocument.Load(fileName, LoadOptions.PreserveWhitespace)
+        Return result
+    End Function
+
+    Public Sub Save()
+        _Document.Save(FileName, SaveOptions.DisableFormatting)
+    End Sub
+
+    Private Function Section(ByVal name As String) As XElement
+        Dim result As XElement = _Document.Root.Element(name)
+        If result Is Nothing Then
+            result = New XElement(name)
+            _Document.Root.Add(result)
+        End If
+        Return result
+    End Function
+
+#Region " Users "
+
+    ''' <summary>
+    ''' The account elements: &lt;account salt=".." hash=".."&gt;&lt;User userId=".." account=".." .../&gt;&lt;/account&gt;.
+    ''' </summary>
+    Private ReadOnly Property Accounts As IEnumerable(Of XElement)
+        Get
+            Return Section("users").Elements("account")
+        End Get
+    End Property
+
+    Public Function FindUser(ByVal attributeName As String, ByVal value As String) As XElement
+        Return Accounts.Select(Function(a) a.Element("User")).FirstOrDefault(Function(u) u IsNot Nothing AndAlso String.Equals(CStr(u.Attribute(attributeName)), value, StringComparison.OrdinalIgnoreCase))
+    End Function
+
+    ''' <summary>
+    ''' The user whose account (and domain, where one is given) matches and whose password hashes
+    ''' to the stored hash; Nothing otherwise. An account without a stored hash has no password
+    ''' and cannot sign in with one.
+    ''' </summary>
+    Public Function FindUserByPassword(ByVal account As String, ByVal domain As String, ByVal password As String) As XElement
+        For Each accountElement As XElement In Accounts
+            Dim user As XElement = accountElement.Element("User")
+            If user Is Nothing OrElse Not String.Equals(CStr(user.Attribute("account")), account, StringComparison.OrdinalIgnoreCase) Then Continue For
+            If Not String.IsNullOrEmpty(domain) AndAlso Not String.Equals(If(CStr(user.Attribute("domain")), ""), domain, StringComparison.OrdinalIgnoreCase) Then Continue For
+            Dim salt As String = CStr(accountElement.Attribute("salt"))
+            Dim hash As String = CStr(accountElement.Attribute("hash"))
+            If String.IsNullOrEmpty(salt) OrElse String.IsNullOrEmpty(hash) Then Return Nothing
+            If HashPassword(If(password, ""), salt) = hash Then Return user
+            Return Nothing
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' Gives the user a new salt and stores the hash of password with it. False when no user has
+    ''' that account (or id).
+    ''' </summary>
+    Public Function SetPassword(ByVal accountOrId As String, ByVal password As String) As Boolean
+        Dim accountElement As XElement = Accounts.FirstOrDefault(Function(a) a.Element("User") IsNot Nothing AndAlso
+                                                                     (String.Equals(CStr(a.Element("User").Attribute("account")), accountOrId, StringComparison.OrdinalIgnoreCase) OrElse
+                                                                      CStr(a.Element("User").Attribute("userId")) = accountOrId))
+        If accountElement Is Nothing Then Return False
+        Dim saltBytes(15) As Byte
+        Using random As New Security.Cryptography.RNGCryptoServiceProvider()
+            random.GetBytes(saltBytes)
+        End Using
+        Dim salt As String = Convert.ToBase64String(saltBytes)
+        accountElement.SetAttributeValue("salt", salt)
+        accountElement.SetAttributeValue("hash", HashPassword(password, salt))
+        accountElement.Element("User").SetAttributeValue("hasPassword", "1")
+        accountElement.Element("User").SetAttributeValue("passwordLastChanged", DateTime.UtcNow.ToString("u"))
+        Save()
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' scrypt over the password followed by the salt, the order in which the server's own user
+    ''' provider joins them; the salt is also scrypt's salt.
+    ''' </summary>
+    Private Shared Function HashPassword(ByVal password As String, ByVal salt As String) As String
+        Dim key As Byte() = SCrypt.Generate(Encoding.UTF8.GetBytes(password & salt), Encoding.UTF8.GetBytes(salt), SCRYPT_N, SCRYPT_R, SCRYPT_P, HASH_LENGTH)
+        Return Convert.ToBase64String(key)
+    End Function
+
+#End Region
+
+#Region " Settings "
+
+    ''' <summary>
+    ''' The stored setting values, in the element form of the model's Setting.Value:
+    ''' &lt;Value setting="n" value=".." userValue=".." allowUserSetting="0|1"/&gt;.
+    ''' </summary>
+    Public ReadOnly Property SettingValues As IEnumerable(Of XElement)
+        Get
+            Return Section("settings").Elements("Value")
+        End Get
+    End Property
+
+    Public Function FindSetting(ByVal settingId As Integer) As XElement
+        Return SettingValues.FirstOrDefault(Function(v) CStr(v.Attribute("setting")) = settingId.ToString())
+    End Function
+
+    ''' <summary>
+    ''' Stores the value element the client sent in place of the one with the same setting number.
+    ''' </summary>
+    Public Function SaveSetting(ByVal value As XElement) As Integer
+        Dim settingId As Integer = CInt(value.Attribute("setting"))
+        Dim existing As XElement = FindSetting(settingId)
+        If existing IsNot Nothing Then
+            existing.ReplaceWith(value)
+        Else
+            Section("settings").Add(value)
+        End If
+        Save()
+        Return settingId
+    End Function
+
+#End Region
+
+#Region " Tree nodes and records "
+
+    ''' <summary>
+    ''' The tree: OU, OUFolder, File, FileFolder and Document elements, each with id, name,
+    ''' parent, parentNodeType and nodeType.
+    ''' </summary>
+    Public ReadOnly Property Nodes As IEnumerable(Of XElement)
+        Get
+            Return Section("nodes").Elements()
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Every other record, under its model element name (OrganizationalUnit, File, Document,
+    ''' DocumentVersion, FileType, Label ...), keyed by its "id" attribute.
+    ''' </summary>
+    Public Function Records(ByVal elementName As String) As IEnumerable(Of XElement)
+        Return Section("records").Elements(elementName)
+    End Function
+
+    Public Function FindRecord(ByVal elementName As String, ByVal attributeName As String, ByVal value As String) As XElement
+        Return Records(elementName).FirstOrDefault(Function(r) CStr(r.Attribute(attributeName)) = value)
+    End Function
+
+    Public Sub AddRecord(ByVal record As XElement)
+        Section("records").Add(record)
+        Save()
+    End Sub
+
+#End Region
+
+End Class

@@ -1,0 +1,252 @@
+' Stands in for the job dispatcher of the GartaNia application server: reads the parameters of
+' the request XML the client's WebService provider writes (&lt;params&gt;&lt;param name=".." value=".."/&gt;...),
+' runs the job from the data file and returns the answer text in the form the provider parses:
+' "" for Nothing, plain text for numbers and flags, &lt;object&gt;&lt;Element .../&gt;&lt;/object&gt; for one
+' object, &lt;list&gt;...&lt;/list&gt; for a list, and &lt;exception&gt;&lt;ExceptionObject .../&gt;&lt;/exception&gt;
+' for an error. Jobs it does not know get such an exception and are logged to the console.
+Imports System.IO
+
+Public Class JobHandler
+
+    Private Const ACTIVE_SESSION_MINUTES As Integer = 10
+    Private Const NODETYPE_DOCUMENT As Integer = 5
+
+    Private ReadOnly _Data As DataStore
+    ' Sessions seen, by the InstanceGUID of the header: who used it and when.
+    Private ReadOnly _Sessions As New Dictionary(Of String, DateTime)(StringComparer.OrdinalIgnoreCase)
+
+    Public Sub New(ByVal data As DataStore)
+        _Data = data
+    End Sub
+
+    ''' <summary>
+    ''' AvailabilityResult.Available (0): the data file has been read.
+    ''' </summary>
+    Public ReadOnly Property Availability As Integer
+        Get
+            Return 0
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' "n;m;" with, in request, &lt;root&gt;&lt;JobName&gt;params-text&lt;/JobName&gt;...&lt;/root&gt;. The answer
+    ''' is &lt;response&gt;&lt;JobName&gt;answer-text&lt;/JobName&gt;...&lt;/response&gt;.
+    ''' </summary>
+    Public Function RunBatch(ByVal jobs As String, ByVal request As String, ByVal caller As CallContext) As String
+        Dim root As XElement = If(String.IsNullOrEmpty(request), New XElement("root"), XElement.Parse(request))
+        Dim response As New XElement("response")
+        For Each part As String In jobs.Split(New Char() {";"c}, StringSplitOptions.RemoveEmptyEntries)
+            Dim job As Integer = CInt(part)
+            Dim name As String = JobName(job)
+            Dim parameters As XElement = root.Element(name)
+            response.Add(New XElement(name, Run(job, If(parameters Is Nothing, String.Empty, parameters.Value), caller)))
+        Next
+        Return response.ToString(SaveOptions.DisableFormatting)
+    End Function
+
+    Public Function Run(ByVal job As Integer, ByVal request As String, ByVal caller As CallContext) As String
+        Dim name As String = JobName(job)
+        Dim p As Dictionary(Of String, String) = ReadParameters(request)
+        Dim answer As String
+        Try
+            If caller.WithAuthentication AndAlso Not String.IsNullOrEmpty(caller.UserName) AndAlso
+               _Data.FindUserByPassword(caller.UserName, String.Empty, caller.Password) Is Nothing Then
+                ' The signed-in user's credentials travel with every call of the authenticated
+                ' methods; a wrong pair is the server's authentication failure.
+                answer = ExceptionAnswer("UserNotFoundException", String.Format("User '{0}' was not found or the password is wrong.", caller.UserName), "WebService.PerformAuthentication")
+            Else
+                If Not String.IsNullOrEmpty(caller.InstanceGuid) Then _Sessions(caller.InstanceGuid) = DateTime.Now
+                answer = RunJob(name, p, caller)
+            End If
+        Catch ex As Exception
+            answer = ExceptionAnswer(ex.GetType().Name, ex.Message, ex.ToString())
+        End Try
+        Console.WriteLine("{0} {1} ({2}) {3} -> {4}", DateTime.Now.ToString("HH:mm:ss"), name, job, Brief(p), Brief(answer))
+        Return answer
+    End Function
+
+    Private Shared Function JobName(ByVal job As Integer) As String
+        Return If([Enum].GetName(GetType(Job), job), job.ToString())
+    End Function
+
+    ''' <summary>
+    ''' Returns Nothing for a job this stand-in does not serve; Run turns that into the exception
+    ''' answer.
+    ''' </summary>
+    Private Function RunJob(ByVal name As String, ByVal p As Dictionary(Of String, String), ByVal caller As CallContext) As String
+        Select Case name
+            ' ---- login and the current user ----
+            Case "User_LoadByAccountAndDomainAndPassword"
+                Return ObjectAnswer(_Data.FindUserByPassword(P_(p, "userAccount"), P_(p, "domain"), P_(p, "password")))
+            Case "User_LoadById"
+                Return ObjectAnswer(_Data.FindUser("userId", P_(p, "userId")))
+            Case "User_LoadByAccount"
+                Return ObjectAnswer(_Data.FindUser("account", P_(p, "userAccount")))
+            Case "User_LoadBySID"
+                Return ObjectAnswer(_Data.FindUser("sid", P_(p, "sid")))
+            Case "User_SetPassword"
+                Return If(_Data.SetPassword(P_(p, "userId"), P_(p, "password")), P_(p, "userId"), "0")
+            Case "User_UpdateUserLanguage"
+                Dim user As XElement = _Data.FindUser("userId", P_(p, "userId"))
+                If user Is Nothing Then Return String.Empty
+                user.SetAttributeValue("language", P_(p, "language"))
+                user.SetAttributeValue("isDefinedBySetting", P_(p, "isDefinedBySetting"))
+                _Data.Save()
+                Return String.Empty
+            Case "General_CheckUserLanguage"
+                Dim user As XElement = _Data.FindUser("userId", P_(p, "userId"))
+                Return If(user Is Nothing, String.Empty, If(CStr(user.Attribute("language")), String.Empty))
+
+            ' ---- settings, among them the licence record ----
+            Case "Setting_LoadById"
+                Return ObjectAnswer(_Data.FindSetting(CInt(P_(p, "settingId"))))
+            Case "Setting_GetValueStringsNew"
+                Return "<object>" & ListAnswer(_Data.SettingValues) & "</object>"
+            Case "Setting_Save"
+                Return _Data.SaveSetting(FirstObject(P_(p, "setting"))).ToString()
+
+            ' ---- licence seats: other sessions used within the last minutes ----
+            Case "GetCountOtherActiveUser"
+                Dim since As DateTime = DateTime.Now.AddMinutes(-ACTIVE_SESSION_MINUTES)
+                Return _Sessions.Where(Function(s) s.Value >= since AndAlso Not String.Equals(s.Key, P_(p, "guid"), StringComparison.OrdinalIgnoreCase)).Count().ToString()
+
+            ' ---- the organisation tree, files and documents ----
+            Case "NodeBase_LoadTreeLevel"
+                Return ListAnswer(TreeLevel(CInt(P_(p, "parentId")), CInt(P_(p, "parentType")), P_(p, "showDocuments") = "1"))
+            Case "NodeBase_LoadByIdAndType"
+                Return ObjectAnswer(WithHasChildren(_Data.Nodes.FirstOrDefault(Function(n) CStr(n.Attribute("id")) = P_(p, "id") AndAlso CStr(n.Attribute("nodeType")) = P_(p, "nodeType")), True))
+            Case "OrganizationalUnitLoadById"
+                Return ObjectAnswer(_Data.FindRecord("OrganizationalUnit", "id", P_(p, "organizationalUnitId")))
+            Case "LoadByIdOUFolder"
+                Return ObjectAnswer(_Data.FindRecord("OUFolder", "id", P_(p, "ouFolderId")))
+            Case "LoadFileById"
+                Return ObjectAnswer(_Data.FindRecord("File", "id", P_(p, "id")))
+            Case "LoadDocumentById"
+                Return ObjectAnswer(_Data.FindRecord("Document", "id", P_(p, "id")))
+            Case "DocumentVersion_LoadLatest"
+                Return ObjectAnswer(_Data.Records("DocumentVersion").Where(Function(v) CStr(v.Attribute("documentId")) = P_(p, "documentId")).
+                                    OrderByDescending(Function(v) CInt(If(CStr(v.Attribute("majorVersion")), "0"))).
+                                    ThenByDescending(Function(v) CInt(If(CStr(v.Attribute("minorVersion")), "0"))).FirstOrDefault())
+
+            ' ---- lists loaded whole ----
+            Case "FileType_LoadAll"
+                Return ListAnswer(_Data.Records("FileType"))
+            Case "LocalizationLabelLoadAll"
+                Return ListAnswer(_Data.Records("Label"))
+            Case "ModificationLogLoadAll"
+                Return ListAnswer(_Data.Records("ModificationLog"))
+
+            ' ---- the client's exception log ----
+            Case "LogExceptionSave"
+                Dim entry As XElement = FirstObject(P_(p, "logException"))
+                Dim id As Integer = _Data.Records(entry.Name.LocalName).Count() + 1
+                entry.SetAttributeValue("id", id)
+                _Data.AddRecord(entry)
+                Console.WriteLine("    client exception: {0}", Brief(CStr(entry.Attribute("message"))))
+                Return id.ToString()
+        End Select
+
+        Console.WriteLine("UNHANDLED JOB {0} params: {1}", name, String.Join(", ", p.Select(Function(kv) kv.Key & "=" & kv.Value)))
+        Return ExceptionAnswer("NotImplementedException", String.Format("The GartaNia server stand-in does not serve the job {0}.", name), String.Empty)
+    End Function
+
+#Region " Tree "
+
+    ''' <summary>
+    ''' The children of the parent node: parentId 0 (or less) gives the top level. Documents come
+    ''' only when the caller asks for them.
+    ''' </summary>
+    Private Function TreeLevel(ByVal parentId As Integer, ByVal parentType As Integer, ByVal showDocuments As Boolean) As IEnumerable(Of XElement)
+        Return _Data.Nodes.Where(Function(n) IsChildOf(n, parentId, parentType) AndAlso (showDocuments OrElse CStr(n.Attribute("nodeType")) <> NODETYPE_DOCUMENT.ToString())).
+                           Select(Function(n) WithHasChildren(n, showDocuments)).ToList()
+    End Function
+
+    Private Shared Function IsChildOf(ByVal node As XElement, ByVal parentId As Integer, ByVal parentType As Integer) As Boolean
+        Dim nodeParent As Integer = CInt(If(CStr(node.Attribute("parent")), "0"))
+        If parentId <= 0 Then Return nodeParent <= 0
+        Return nodeParent = parentId AndAlso CInt(If(CStr(node.Attribute("parentNodeType")), "0")) = parentType
+    End Function
+
+    ''' <summary>
+    ''' A copy of the node whose hasChildren says whether the data holds nodes below it.
+    ''' </summary>
+    Private Function WithHasChildren(ByVal node As XElement, ByVal countDocuments As Boolean) As XElement
+        If node Is Nothing Then Return Nothing
+        Dim id As Integer = CInt(node.Attribute("id"))
+        Dim nodeType As Integer = CInt(node.Attribute("nodeType"))
+        Dim result As New XElement(node)
+        Dim hasChildren As Boolean = _Data.Nodes.Any(Function(n) IsChildOf(n, id, nodeType) AndAlso (countDocuments OrElse CStr(n.Attribute("nodeType")) <> NODETYPE_DOCUMENT.ToString()))
+        result.SetAttributeValue("hasChildren", If(hasChildren, "1", "0"))
+        Return result
+    End Function
+
+#End Region
+
+#Region " Request and answer forms "
+
+    ''' <summary>
+    ''' The param elements of the request (names as sent, compared without case).
+    ''' </summary>
+    Private Shared Function ReadParameters(ByVal request As String) As Dictionary(Of String, String)
+        Dim result As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+        If String.IsNullOrWhiteSpace(request) Then Return result
+        Dim root As XElement = XElement.Parse(request)
+        For Each param As XElement In root.DescendantsAndSelf("param")
+            result(CStr(param.Attribute("name"))) = If(CStr(param.Attribute("value")), String.Empty)
+        Next
+        Return result
+    End Function
+
+    ''' <summary>
+    ''' A parameter the job needs; missing, it is the same error the server's own request reader
+    ''' gives.
+    ''' </summary>
+    Private Shared Function P_(ByVal p As Dictionary(Of String, String), ByVal name As String) As String
+        Dim value As String = Nothing
+        If Not p.TryGetValue(name, value) Then Throw New ArgumentException("Missing argument in web service call.", name)
+        Return value
+    End Function
+
+    ''' <summary>
+    ''' The element an object's ToXmlString wrote: the first child of &lt;object&gt;, else the root.
+    ''' </summary>
+    Private Shared Function FirstObject(ByVal xml As String) As XElement
+        Dim root As XElement = XElement.Parse(xml)
+        If root.Name.LocalName = "object" AndAlso root.Elements().Any() Then Return New XElement(root.Elements().First())
+        Return root
+    End Function
+
+    Private Shared Function ObjectAnswer(ByVal element As XElement) As String
+        If element Is Nothing Then Return String.Empty
+        Return "<object>" & element.ToString(SaveOptions.DisableFormatting) & "</object>"
+    End Function
+
+    Private Shared Function ListAnswer(ByVal elements As IEnumerable(Of XElement)) As String
+        Return New XElement("list", elements.Select(Function(e) New XElement(e))).ToString(SaveOptions.DisableFormatting)
+    End Function
+
+    ''' <summary>
+    ''' The form ExceptionObject reads: the provider raises the matching event or throws
+    ''' ServerException/ExceptionOnServer with the message.
+    ''' </summary>
+    Private Shared Function ExceptionAnswer(ByVal exceptionType As String, ByVal message As String, ByVal messageLong As String) As String
+        Return New XElement("exception",
+                            New XElement("ExceptionObject",
+                                         New XAttribute("message", message),
+                                         New XAttribute("messagelong", If(messageLong, String.Empty)),
+                                         New XAttribute("exceptiontype", exceptionType))).ToString(SaveOptions.DisableFormatting)
+    End Function
+
+    Private Shared Function Brief(ByVal text As String) As String
+        If text Is Nothing Then Return "(null)"
+        If text.Length = 0 Then Return "(empty)"
+        Return If(text.Length > 160, text.Substring(0, 160) & "...", text)
+    End Function
+
+    Private Shared Function Brief(ByVal p As Dictionary(Of String, String)) As String
+        Return Brief(String.Join(" ", p.Where(Function(kv) Not kv.Key.Equals("password", StringComparison.OrdinalIgnoreCase)).Select(Function(kv) kv.Key & "=" & kv.Value)))
+    End Function
+
+#End Region
+
+End Class

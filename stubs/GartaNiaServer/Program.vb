@@ -1,0 +1,157 @@
+' Stands in for the GartaNia application server (the web server behind 009's
+' GartaNiaServiceClient) and its SQL Server database, which cannot be had here. It listens on
+' http://127.0.0.1:<port>/ and answers the five web methods the client posts JSON to:
+' IsAvailable, Execute, ExecuteBatch, ExecuteWithAuthentication, ExecuteBatchWithAuthentication.
+' Each job's answer is built by JobHandler from the request XML and from the data file
+' (DataStore), which is written back when a job saves something.
+'
+'   mono GartaNiaServer.exe [port] [data.xml]
+'   mono GartaNiaServer.exe --set-password <account> <password> [data.xml]
+'
+' The port defaults to the Port setting of GartaNiaServer.exe.config (8790), the data file to
+' data.xml beside the program. Stop it with Enter or by ending its process.
+Imports System.Configuration
+Imports System.IO
+Imports System.Net
+Imports System.Text
+Imports Newtonsoft.Json.Linq
+
+Module Program
+
+    Function Main(ByVal args As String()) As Integer
+        If args.Length >= 3 AndAlso args(0) = "--set-password" Then
+            Dim store As DataStore = DataStore.Load(DataFileName(If(args.Length > 3, args(3), Nothing)))
+            If Not store.SetPassword(args(1), args(2)) Then
+                Console.WriteLine("No user with account '{0}' in {1}.", args(1), store.FileName)
+                Return 1
+            End If
+            Console.WriteLine("Password of '{0}' set in {1}.", args(1), store.FileName)
+            Return 0
+        End If
+
+        Dim port As Integer = If(args.Length > 0, CInt(args(0)), CInt(If(ConfigurationManager.AppSettings("Port"), "8790")))
+        Dim data As DataStore = DataStore.Load(DataFileName(If(args.Length > 1, args(1), Nothing)))
+        Dim handler As New JobHandler(data)
+
+        Dim listener As New HttpListener()
+        listener.Prefixes.Add(String.Format("http://127.0.0.1:{0}/", port))
+        listener.Start()
+        Console.WriteLine("GartaNia server stand-in on http://127.0.0.1:{0}/ (data: {1})", port, data.FileName)
+
+        Dim worker As New Threading.Thread(Sub() Serve(listener, handler))
+        worker.IsBackground = True
+        worker.Start()
+        If Console.IsInputRedirected Then
+            worker.Join()
+        Else
+            Console.ReadLine()
+        End If
+        listener.Stop()
+        Return 0
+    End Function
+
+    ''' <summary>
+    ''' A file named on the command line is taken from the current folder; the DataFile setting
+    ''' from the program's folder (where the build copies data.xml).
+    ''' </summary>
+    Private Function DataFileName(ByVal given As String) As String
+        If Not String.IsNullOrEmpty(given) Then Return Path.GetFullPath(given)
+        Return Path.Combine(AppDomain.CurrentDomain.BaseDirectory, If(ConfigurationManager.AppSettings("DataFile"), "data.xml"))
+    End Function
+
+    ''' <summary>
+    ''' One request at a time, so the data file is never read and written by two jobs at once.
+    ''' </summary>
+    Private Sub Serve(ByVal listener As HttpListener, ByVal handler As JobHandler)
+        While listener.IsListening
+            Dim context As HttpListenerContext
+            Try
+                context = listener.GetContext()
+            Catch ex As HttpListenerException
+                Exit While
+            End Try
+            Try
+                Respond(context, handler)
+            Catch ex As Exception
+                Console.WriteLine("ERROR {0}: {1}", context.Request.Url.AbsolutePath, ex.Message)
+                Try
+                    WriteJson(context.Response, 500, New JObject(New JProperty("Message", ex.Message)))
+                Catch
+                End Try
+            End Try
+        End While
+    End Sub
+
+    ''' <summary>
+    ''' The method is the last path segment (base url/MethodName). The body is the JSON the
+    ''' client's ServiceClient posts: {"header": json-text, "job": number, "request": xml} or, for
+    ''' a batch, {"header": ..., "jobs": "n;m;", "request": "&lt;root&gt;..."}. The reply is
+    ''' {"d": answer}.
+    ''' </summary>
+    Private Sub Respond(ByVal context As HttpListenerContext, ByVal handler As JobHandler)
+        Dim method As String = context.Request.Url.AbsolutePath.TrimEnd("/"c)
+        method = method.Substring(method.LastIndexOf("/"c) + 1)
+        If context.Request.HttpMethod <> "POST" Then
+            WriteJson(context.Response, 405, New JObject(New JProperty("Message", "POST only")))
+            Return
+        End If
+
+        Dim bodyText As String
+        Using reader As New StreamReader(context.Request.InputStream, Encoding.UTF8)
+            bodyText = reader.ReadToEnd()
+        End Using
+        Dim body As JObject = If(String.IsNullOrWhiteSpace(bodyText), New JObject(), JObject.Parse(bodyText))
+
+        Select Case method
+            Case "IsAvailable"
+                Console.WriteLine("IsAvailable -> {0}", handler.Availability)
+                WriteJson(context.Response, 200, New JObject(New JProperty("d", handler.Availability)))
+
+            Case "Execute", "ExecuteWithAuthentication", "ExecuteBatch", "ExecuteBatchWithAuthentication"
+                Dim caller As CallContext = CallContext.FromHeader(CStr(body("header")), method.EndsWith("WithAuthentication"))
+                Dim request As String = If(CStr(body("request")), String.Empty)
+                Dim answer As String
+                If method.StartsWith("ExecuteBatch") Then
+                    answer = handler.RunBatch(If(CStr(body("jobs")), String.Empty), request, caller)
+                Else
+                    answer = handler.Run(CInt(body("job")), request, caller)
+                End If
+                WriteJson(context.Response, 200, New JObject(New JProperty("d", answer)))
+
+            Case Else
+                Console.WriteLine("UNKNOWN METHOD {0}", method)
+                WriteJson(context.Response, 404, New JObject(New JProperty("Message", "No web service found at " & method)))
+        End Select
+    End Sub
+
+    Private Sub WriteJson(ByVal response As HttpListenerResponse, ByVal status As Integer, ByVal value As JObject)
+        Dim bytes As Byte() = Encoding.UTF8.GetBytes(value.ToString(Newtonsoft.Json.Formatting.None))
+        response.StatusCode = status
+        response.ContentType = "application/json; charset=utf-8"
+        response.ContentLength64 = bytes.Length
+        response.OutputStream.Write(bytes, 0, bytes.Length)
+        response.OutputStream.Close()
+    End Sub
+
+End Module
+
+''' <summary>
+''' Who calls: the client's session (InstanceGUID of the header) and, on the
+''' WithAuthentication methods, the user name and password of the signed-in user.
+''' </summary>
+Public Class CallContext
+    Public Property InstanceGuid As String = String.Empty
+    Public Property UserName As String = String.Empty
+    Public Property Password As String = String.Empty
+    Public Property WithAuthentication As Boolean
+
+    Public Shared Function FromHeader(ByVal headerJson As String, ByVal withAuthentication As Boolean) As CallContext
+        Dim result As New CallContext With {.WithAuthentication = withAuthentication}
+        If String.IsNullOrWhiteSpace(headerJson) Then Return result
+        Dim header As JObject = JObject.Parse(headerJson)
+        result.InstanceGuid = If(CStr(header("InstanceGUID")), String.Empty)
+        result.UserName = If(CStr(header("Username")), String.Empty)
+        result.Password = If(CStr(header("Password")), String.Empty)
+        Return result
+    End Function
+End Class
