@@ -24,8 +24,6 @@ Namespace DevComponents.DotNetBar
 
         ''' <summary>The colour of the text (Color.Empty keeps the ForeColor).</summary>
         Public Property TextColor As Color
-        ''' <summary>The image shown while the button is disabled; Nothing for a grey copy of Image.</summary>
-        Public Property DisabledImage As Image
             Get
                 Return ForeColor
             End Get
@@ -33,6 +31,8 @@ Namespace DevComponents.DotNetBar
                 If Not value.IsEmpty Then ForeColor = value
             End Set
         End Property
+        ''' <summary>The image shown while the button is disabled; Nothing for a grey copy of Image.</summary>
+        Public Property DisabledImage As Image
         Public Property ShowSubItems As Boolean = True
         Public Property SubItemsExpandWidth As Integer
         Public Property ColorScheme As New ColorScheme

@@ -26,6 +26,13 @@ Namespace UserInterface.Forms
         FormDesignRibbonTabItem
     End Enum
 
+    ''' <summary>
+    ''' The state the versions button is shown for: whether the organisation tree had the focus.
+    ''' </summary>
+    Public Class ShowVersionButtonItemView
+        Public Property OuTreeFocused As Boolean
+    End Class
+
 End Namespace
 
 Namespace UserInterface.Contact

@@ -76,7 +76,7 @@ Namespace Model.Providers.WebService
         End Sub
 
         Private Sub New(ByVal session As GartaNia.Fundamentals.Model.Session.WebServiceSession, _
-                        ByVal user As Users.User, ByVal userName As String, ByVal password As String)
+                        ByVal user As GartaNia.Fundamentals.Model.Users.User, ByVal userName As String, ByVal password As String)
             MyBase.New(user, userName, password)
             'add web service fields
             Me._Session = session
@@ -133,9 +133,9 @@ Namespace Model.Providers.WebService
 
                 'IF SETTING IS NOT LOADED, USE DEFAULT VALUE 120
                 'the only call in which setting is not loaded, should be user authentication
-                If Setting.Value.AllValueStringsNewAreLoaded = False Then Return 120
+                If GartaNia.Fundamentals.Model.Setting.Value.AllValueStringsNewAreLoaded = False Then Return 120
 
-                Return Setting.Value.GetValueNew(Me, GartaNia.Fundamentals.Model.Setting.SettingEnum.WebServiceTimeout).Value
+                Return GartaNia.Fundamentals.Model.Setting.Value.GetValueNew(Me, GartaNia.Fundamentals.Model.Setting.SettingEnum.WebServiceTimeout)(GartaNia.Fundamentals.Model.Setting.TypeSetting.UserSetting)
             End Get
         End Property
 
@@ -149,9 +149,9 @@ Namespace Model.Providers.WebService
                     ' 600 seconds is ten times the 120-second fallback. Unlike
                     ' WebServiceTimeoutSeconds, any failure while reading the setting also falls
                     ' back to 600.
-                    If Setting.Value.AllValueStringsNewAreLoaded = False Then Return 600
+                    If GartaNia.Fundamentals.Model.Setting.Value.AllValueStringsNewAreLoaded = False Then Return 600
 
-                    Return Setting.Value.GetValueNew(Me, GartaNia.Fundamentals.Model.Setting.SettingEnum.DecupleWebServiceTimeoutSeconds).Value
+                    Return GartaNia.Fundamentals.Model.Setting.Value.GetValueNew(Me, GartaNia.Fundamentals.Model.Setting.SettingEnum.DecupleWebServiceTimeoutSeconds)(GartaNia.Fundamentals.Model.Setting.TypeSetting.UserSetting)
                 Catch ex As Exception
                 End Try
 
@@ -284,7 +284,7 @@ Namespace Model.Providers.WebService
             Try
                 ' Logging failures are swallowed so that trouble with the event log never replaces
                 ' the result of the check.
-                EventLog.WriteEntry("CheckWebServer failed: " + vbCrLf + ex.ToString, Diagnostics.EventLogEntryType.Warning)
+                EventLog.WriteEntry("CheckWebServer failed: " + vbCrLf + ex.ToString, System.Diagnostics.EventLogEntryType.Warning)
             Catch
             End Try
         End Sub

@@ -416,7 +416,7 @@ Namespace Model.Providers.WebService
 
             ' Caching and cache clearing apply to single jobs only. Both use Execute_Job, so a
             ' batch run never saves or clears a cached string here.
-            If Not IsBatch AndAlso Me(Execute_Job) Then
+            If Not IsBatch AndAlso IsCachedJob(Execute_Job) Then
                 SaveString(Execute_Job, responseString)
             End If
 

@@ -281,5 +281,27 @@ Namespace Model.Providers.WebService
         Private _EmailMessage As Providers.Email.EmailMessage
         Private _CopyCutPasteCommand As Providers.CopyCutPaste.Command
         Private _CopyCutPasteObjectIdent As Providers.CopyCutPaste.ObjectIdent
+
+        ''' <summary>The user the session was opened for; SetCurrentUserIdAsRealUserId sets it.</summary>
+        Private _RealUserId As Integer
+        Private _ClientAppVersion As AppVersion
+
+        ''' <summary>The id of the user the session was opened for.</summary>
+        Public ReadOnly Property RealUserId As Integer
+            Get
+                Return _RealUserId
+            End Get
+        End Property
+
+        ''' <summary>The name of the element and attribute that tell the server a reply goes to an Office add-in.</summary>
+        Public Const ISOFFICEADDIN_NAME As String = "isOfficeAddin"
+
+        ''' <summary>True when the provider serves an Office add-in; every job tells the server so.</summary>
+        Public Property IsOfficeAddin As Boolean
+
+        ''' <summary>The counter frequency QueryPerformanceCounter counts in (ticks per second).</summary>
+        Private Shared Sub QueryPerformanceFrequency(ByRef value As Long)
+            value = System.Diagnostics.Stopwatch.Frequency
+        End Sub
     End Class
 End Namespace
