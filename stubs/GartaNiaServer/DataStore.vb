@@ -29,6 +29,13 @@ Public Class DataStore
         Return result
     End Function
 
+    ''' <summary>
+    ''' Reads the file again, taking in what was changed in it by hand.
+    ''' </summary>
+    Public Sub Reload()
+        _Document = XDocument.Load(FileName, LoadOptions.PreserveWhitespace)
+    End Sub
+
     Public Sub Save()
         _Document.Save(FileName, SaveOptions.DisableFormatting)
     End Sub

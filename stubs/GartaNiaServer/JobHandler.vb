@@ -135,6 +135,13 @@ Public Class JobHandler
                 Return ListAnswer(_Data.Records("Label"))
             Case "ModificationLogLoadAll"
                 Return ListAnswer(_Data.Records("ModificationLog"))
+            Case "LoadAllView"
+                Return ListAnswer(_Data.Records("View"))
+
+            ' ---- the licence: read again from the data file ----
+            Case "ReloadLicense"
+                _Data.Reload()
+                Return String.Empty
 
             ' ---- the client's exception log ----
             Case "LogExceptionSave"

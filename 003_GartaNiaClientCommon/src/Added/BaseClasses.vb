@@ -56,8 +56,8 @@ Namespace Global.GartaNia.Client.UserInterface.BaseClasses
 
         Public Class SaveObjectEventArgs
             Inherits EventArgs
-            Public Property Cancel As Boolean
-            Public Property Success As Boolean = True
+            ''' <summary>Set by the handler that saved the object.</summary>
+            Public Property ObjectSaved As Boolean
         End Class
 
         Public Event LabelRender()
@@ -119,7 +119,7 @@ Namespace Global.GartaNia.Client.UserInterface.BaseClasses
             End Get
         End Property
 
-        Protected ReadOnly Property ErrorProvider As System.Windows.Forms.ErrorProvider
+        Protected ReadOnly Property DocumentBaseErrorProvider As System.Windows.Forms.ErrorProvider
             Get
                 If _ErrorProvider Is Nothing Then
                     _ErrorProvider = New System.Windows.Forms.ErrorProvider() With {.ContainerControl = Me}
@@ -128,9 +128,11 @@ Namespace Global.GartaNia.Client.UserInterface.BaseClasses
             End Get
         End Property
 
-        Public Sub ClearAllErrrors()
-            If _ErrorProvider IsNot Nothing Then _ErrorProvider.Clear()
-            IsValidated = True
+        ''' <summary>Tells the user that the name is taken (with details when given).</summary>
+        Protected Sub MessageBoxShowThisNameAlreadyExists(isCritical As Boolean, details As String)
+            Dim text As String = Global.GartaNia.Client.Label.GetLabel("@General_AnItemWithThatNameAlreadyExist")
+            If Not String.IsNullOrEmpty(details) Then text &= Environment.NewLine & details
+            Global.GartaNia.Client.Common.MyApplication.MsgBox(text, If(isCritical, MsgBoxStyle.Critical, MsgBoxStyle.Exclamation), Global.GartaNia.Client.Label.GetLabel("@General_GartaNia"), FindForm())
         End Sub
 
         Protected Overrides Sub OnLoad(e As EventArgs)
@@ -142,11 +144,11 @@ Namespace Global.GartaNia.Client.UserInterface.BaseClasses
             MyBase.OnLoad(e)
         End Sub
 
-        ''' <summary>Raises SaveObject; True when no handler cancelled or failed the save.</summary>
+        ''' <summary>Raises SaveObject; True when a handler saved the object (ObjectSaved).</summary>
         Public Overridable Function ValidateAndSave() As Boolean
             Dim args As New SaveObjectEventArgs()
             RaiseEvent SaveObject(Me, args)
-            If args.Cancel OrElse Not args.Success Then Return False
+            If Not args.ObjectSaved Then Return False
             AfterSaveSuccess()
             Return True
         End Function

@@ -150,6 +150,14 @@ Namespace Global.GartaNia.Client.App
             End If
         End Sub
 
+        ''' <summary>The program's running process (the one ShowProgress shows), made when there is none.</summary>
+        Public Shared Function GetProgress() As RunningProcess
+            If _Shared Is Nothing Then
+                _Shared = New RunningProcess(Global.GartaNia.Client.Label.GetLabel("@General_GartaNiaIsWorking"), Nothing, True)
+            End If
+            Return _Shared
+        End Function
+
         ''' <summary>Shows the program's progress window with text, over owner when given.</summary>
         Public Shared Sub ShowProgress(text As String, centerOnOwner As Boolean, Optional owner As System.Windows.Forms.Form = Nothing)
             If _Shared Is Nothing Then

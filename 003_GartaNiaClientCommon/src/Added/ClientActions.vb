@@ -122,19 +122,22 @@ Namespace Global.GartaNia.Client
         End Sub
 
         ''' <summary>
-        ''' Opens the form of document (its document type's design form) modally over owner.
-        ''' OK when the user saved; the document then holds the entered values.
+        ''' Opens the form of document (its document type's design form) modally over owner, after
+        ''' waiting officeDocumentSleep milliseconds (so that an Office window can let go first).
+        ''' OK when the user saved; the document then holds the entered values and, with
+        ''' saveToDatabase, is saved. actionType tells what was done.
         ''' </summary>
-        Public Shared Function Document_Edit(document As Global.GartaNia.Fundamentals.Model.Document, owner As System.Windows.Forms.Form, documentTypeId As Integer, isModal As Boolean, isReadOnly As Boolean, parentNode As Object,
-                                             saveToDatabase As Boolean, isNewVersion As Boolean, ByRef actionType As ActionModel.Action.ActionType,
-                                             openFormMode As UserInterface.Designer.NewModelFormDesignBase.OpenFormMode, useSaveLabel As Boolean, isCheckIn As Boolean, callback As Object, isFromWorkflow As Boolean) As System.Windows.Forms.DialogResult
+        Public Shared Function Document_Edit(document As Global.GartaNia.Fundamentals.Model.Document, owner As System.Windows.Forms.Form, officeDocumentSleep As Integer, isModal As Boolean, hidePermissions As Boolean, parentNode As Object,
+                                             saveToDatabase As Boolean, isNewVersion As Boolean, Optional ByRef actionType As ActionModel.Action.ActionType = ActionModel.Action.ActionType.None,
+                                             Optional openFormMode As UserInterface.Designer.NewModelFormDesignBase.OpenFormMode = UserInterface.Designer.NewModelFormDesignBase.OpenFormMode.Edit,
+                                             Optional useSaveLabel As Boolean = False, Optional isCheckIn As Boolean = False, Optional callback As Object = Nothing, Optional isFromWorkflow As Boolean = False) As System.Windows.Forms.DialogResult
             If document Is Nothing Then Return System.Windows.Forms.DialogResult.Cancel
-            If documentTypeId > 0 Then document.DocumentTypeId = documentTypeId
+            If officeDocumentSleep > 0 Then System.Threading.Thread.Sleep(officeDocumentSleep)
             Dim form As Global.GartaNia.Fundamentals.Model.MetaForms.Form = Nothing
             Dim provider As Global.GartaNia.Fundamentals.Model.Provider = Global.GartaNia.Client.Common.MyApplication.Provider
             Dim documentType As Global.GartaNia.Fundamentals.Model.DocumentType = Global.GartaNia.Fundamentals.Model.DocumentType.LoadById(provider, document.DocumentTypeId)
             If documentType IsNot Nothing Then form = Global.GartaNia.Functions.MetaFormCache.MetaForm(provider, documentType.DesignId)
-            Using design As New UserInterface.Designer.DocumentFormDesign(document, form, saveToDatabase, isReadOnly, True, True) With {.UseSaveLabelForCreateButton = useSaveLabel, .TypeOpenForm = openFormMode}
+            Using design As New UserInterface.Designer.DocumentFormDesign(document, form, saveToDatabase) With {.UseSaveLabelForCreateButton = useSaveLabel, .TypeOpenForm = openFormMode}
                 Dim result As System.Windows.Forms.DialogResult = CommonFunctions.OpenGartaniaObjectDocument("Document_" & document.Id.ToString(), design, Label.GetLabel("@General_Document"), owner)
                 actionType = If(result = System.Windows.Forms.DialogResult.OK, ActionModel.Action.ActionType.Edit, ActionModel.Action.ActionType.None)
                 Return result
@@ -179,29 +182,66 @@ Namespace Global.GartaNia.Client
     End Namespace
 
     Namespace Forms
-        ''' <summary>Shows an error: its message, and its details (the full exception text) below.</summary>
+        ''' <summary>The picture an error window shows beside its message.</summary>
+        Public Enum ExceptionMessageDialogImage
+            [Error]
+            FatalError
+            Information
+            InformationDialogImage
+            ProgramExceptionDialogImage
+            SecurityExceptionDialogImage
+            [Stop]
+            UserExceptionDialogImage
+            Waring_All
+            Warning
+            WebServerOfflineDialogImage
+        End Enum
+
+        ''' <summary>
+        ''' Shows an error: its message, the matching system picture, and its details (the full
+        ''' exception text) below.
+        ''' </summary>
         Public Class ExceptionMessage
             Inherits System.Windows.Forms.Form
 
-            Public Sub New(ex As Exception)
-                Me.New(If(ex Is Nothing, String.Empty, ex.Message), If(ex Is Nothing, String.Empty, ex.ToString()))
+            Public Sub New(ex As Exception, Optional dialogImage As ExceptionMessageDialogImage = ExceptionMessageDialogImage.Error)
+                Me.New(If(ex Is Nothing, String.Empty, ex.Message), If(ex Is Nothing, String.Empty, ex.ToString()), dialogImage)
             End Sub
 
-            Public Sub New(message As String, Optional details As String = "")
+            Public Sub New(message As String, Optional details As String = "", Optional dialogImage As ExceptionMessageDialogImage = ExceptionMessageDialogImage.Error)
                 Text = Label.GetLabel("@General_GartaNia")
                 Size = New System.Drawing.Size(520, 320)
                 StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
+                Me.DialogImage = dialogImage
                 Dim detailsBox As New System.Windows.Forms.TextBox() With {.Multiline = True, .ReadOnly = True, .ScrollBars = System.Windows.Forms.ScrollBars.Both, .Dock = System.Windows.Forms.DockStyle.Fill, .Text = details}
-                Dim messageLabel As New System.Windows.Forms.Label() With {.Dock = System.Windows.Forms.DockStyle.Top, .Height = 48, .Text = message}
+                Dim picture As New System.Windows.Forms.PictureBox() With {.Dock = System.Windows.Forms.DockStyle.Left, .Width = 48, .SizeMode = System.Windows.Forms.PictureBoxSizeMode.CenterImage, .Image = SystemPicture(dialogImage).ToBitmap()}
+                Dim messageLabel As New System.Windows.Forms.Label() With {.Dock = System.Windows.Forms.DockStyle.Fill, .Text = message}
+                Dim top As New System.Windows.Forms.Panel() With {.Dock = System.Windows.Forms.DockStyle.Top, .Height = 56}
+                top.Controls.Add(messageLabel)
+                top.Controls.Add(picture)
                 Dim closeButton As New System.Windows.Forms.Button() With {.Dock = System.Windows.Forms.DockStyle.Bottom, .Text = Label.GetLabel("@General_Close"), .DialogResult = System.Windows.Forms.DialogResult.OK}
                 Controls.Add(detailsBox)
-                Controls.Add(messageLabel)
+                Controls.Add(top)
                 Controls.Add(closeButton)
                 AcceptButton = closeButton
                 Me.Message = message
             End Sub
 
             Public ReadOnly Property Message As String
+            Public ReadOnly Property DialogImage As ExceptionMessageDialogImage
+
+            Private Shared Function SystemPicture(dialogImage As ExceptionMessageDialogImage) As System.Drawing.Icon
+                Select Case dialogImage
+                    Case ExceptionMessageDialogImage.Information, ExceptionMessageDialogImage.InformationDialogImage
+                        Return System.Drawing.SystemIcons.Information
+                    Case ExceptionMessageDialogImage.Warning, ExceptionMessageDialogImage.Waring_All, ExceptionMessageDialogImage.WebServerOfflineDialogImage, ExceptionMessageDialogImage.UserExceptionDialogImage
+                        Return System.Drawing.SystemIcons.Warning
+                    Case ExceptionMessageDialogImage.SecurityExceptionDialogImage
+                        Return System.Drawing.SystemIcons.Shield
+                    Case Else
+                        Return System.Drawing.SystemIcons.Error
+                End Select
+            End Function
         End Class
     End Namespace
 End Namespace

@@ -49,7 +49,7 @@ Namespace Global.GartaNia.Client.UserInterface.Designer
         Public Overrides Function ValidateAndSave() As Boolean
             If File Is Nothing OrElse IsReadOnly Then Return False
             If String.IsNullOrWhiteSpace(_TitleBox.Text) Then
-                ErrorProvider.SetError(_TitleBox, Global.GartaNia.Client.Label.GetLabel("@Validation_RequiredFieldsAreNotFilledOut"))
+                DocumentBaseErrorProvider.SetError(_TitleBox, Global.GartaNia.Client.Label.GetLabel("@Validation_RequiredFieldsAreNotFilledOut"))
                 IsValidated = False
                 Return False
             End If
@@ -58,7 +58,8 @@ Namespace Global.GartaNia.Client.UserInterface.Designer
             File.Description = _DescriptionBox.Text
             File.Save(False, False, False)
             If ReloadFileNumberAfterSave Then _NumberBox.Text = File.Number
-            Return MyBase.ValidateAndSave()
+            AfterSaveSuccess()
+            Return True
         End Function
     End Class
 
@@ -119,7 +120,8 @@ Namespace Global.GartaNia.Client.UserInterface.Designer
             Document.Title = _TitleBox.Text.Trim()
             Document.Description = _DescriptionBox.Text
             If _SaveToDatabase AndAlso Document.Id > 0 Then Document.Save(False, False, False)
-            Return MyBase.ValidateAndSave()
+            AfterSaveSuccess()
+            Return True
         End Function
     End Class
 End Namespace
@@ -165,13 +167,14 @@ Namespace Global.GartaNia.Client.UserInterface.FileFolder
         Public Overrides Function ValidateAndSave() As Boolean
             If _FileFolder Is Nothing OrElse IsReadOnly Then Return False
             If String.IsNullOrWhiteSpace(_NameBox.Text) Then
-                ErrorProvider.SetError(_NameBox, Global.GartaNia.Client.Label.GetLabel("@Validation_RequiredFieldsAreNotFilledOut"))
+                DocumentBaseErrorProvider.SetError(_NameBox, Global.GartaNia.Client.Label.GetLabel("@Validation_RequiredFieldsAreNotFilledOut"))
                 Return False
             End If
             _FileFolder.Name = _NameBox.Text.Trim()
             _FileFolder.Description = _DescriptionBox.Text
             _FileFolder.Save()
-            Return MyBase.ValidateAndSave()
+            AfterSaveSuccess()
+            Return True
         End Function
     End Class
 End Namespace
@@ -207,13 +210,14 @@ Namespace Global.GartaNia.Client.UserInterface.OUFolder
         Public Overrides Function ValidateAndSave() As Boolean
             If OUFolder Is Nothing OrElse IsReadOnly Then Return False
             If String.IsNullOrWhiteSpace(_NameBox.Text) Then
-                ErrorProvider.SetError(_NameBox, Global.GartaNia.Client.Label.GetLabel("@Validation_RequiredFieldsAreNotFilledOut"))
+                DocumentBaseErrorProvider.SetError(_NameBox, Global.GartaNia.Client.Label.GetLabel("@Validation_RequiredFieldsAreNotFilledOut"))
                 Return False
             End If
             OUFolder.Name = _NameBox.Text.Trim()
             OUFolder.Description = _DescriptionBox.Text
             OUFolder.Save()
-            Return MyBase.ValidateAndSave()
+            AfterSaveSuccess()
+            Return True
         End Function
     End Class
 End Namespace

@@ -37,6 +37,59 @@ Namespace Global.GartaNia.Client
         Private Shared ReadOnly _DocumentPermissions As New Dictionary(Of Integer, ClientObjects.Permission)
         Private Shared ReadOnly _SyncRoot As New Object
 
+        ''' <summary>The buttons of the explorer's navigation pane (a set of flags).</summary>
+        <Flags()>
+        Public Enum VisibleButtons
+            None = 0
+            OU = 1
+            AB = 2
+            Dossiers = 4
+            Search = 8
+            Task = 16
+            MailList = 32
+            EP = 64
+            Agenda = 128
+        End Enum
+
+        Private Shared _GeneralPermission As ClientObjects.Permission
+        Private Shared ReadOnly _OuPermissions As New Dictionary(Of Integer, ClientObjects.Permission)
+        Private Shared ReadOnly _FormFolderPermissions As New Dictionary(Of Integer, ClientObjects.Permission)
+
+        ''' <summary>The functions the current user may use anywhere in GartaNia (loaded once).</summary>
+        Public Shared ReadOnly Property GeneralPermission As ClientObjects.Permission
+            Get
+                SyncLock _SyncRoot
+                    If _GeneralPermission Is Nothing Then
+                        _GeneralPermission = New ClientObjects.Permission(Global.GartaNia.Fundamentals.Model.Permission.Permission.LoadPermission(Provider, Global.GartaNia.Fundamentals.Enums.TableId.GartaNia, 1))
+                    End If
+                    Return _GeneralPermission
+                End SyncLock
+            End Get
+        End Property
+
+        Public Shared Function OuPermission(ouId As Integer) As ClientObjects.Permission
+            Return GetPermission(_OuPermissions, Global.GartaNia.Fundamentals.Enums.TableId.OU, ouId)
+        End Function
+
+        Public Shared Function FormFolderPermission(formFolderId As Integer) As ClientObjects.Permission
+            Return GetPermission(_FormFolderPermissions, Global.GartaNia.Fundamentals.Enums.TableId.FormFolder, formFolderId)
+        End Function
+
+        ''' <summary>Drops the loaded document permissions.</summary>
+        Public Shared Sub ResetDocumentPermission()
+            SyncLock _SyncRoot
+                _DocumentPermissions.Clear()
+            End SyncLock
+        End Sub
+
+        ''' <summary>The open form whose type has the full name typeFullName; Nothing when none is open.</summary>
+        Public Shared Function OpenFormsGetByTypeFullName(typeFullName As String) As System.Windows.Forms.Form
+            For Each form As System.Windows.Forms.Form In System.Windows.Forms.Application.OpenForms
+                If form.GetType().FullName = typeFullName Then Return form
+            Next
+            Return Nothing
+        End Function
+
         Private Shared ReadOnly Property Provider As Global.GartaNia.Fundamentals.Model.Provider
             Get
                 Return Global.GartaNia.Client.Common.MyApplication.Provider
@@ -86,9 +139,10 @@ Namespace Global.GartaNia.Client
             End SyncLock
         End Sub
 
-        ''' <summary>Drops the loaded OU folder permissions.</summary>
+        ''' <summary>Drops the loaded OU and OU folder permissions.</summary>
         Public Shared Sub ResetOuPermission()
             SyncLock _SyncRoot
+                _OuPermissions.Clear()
                 _OuFolderPermissions.Clear()
             End SyncLock
         End Sub

@@ -64,7 +64,7 @@ Public Class CustomData
             End If
         Next
 
-        Dim resultObjectList As GartaNiaObjectList(Of Field) = Global.GartaNia.Fundamentals.Model.MetaForms.Field.LoadByNameList(provider, allFieldNames, Nothing)
+        Dim resultObjectList As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field) = Global.GartaNia.Fundamentals.Model.MetaForms.Field.LoadByNameList(provider, allFieldNames, Nothing)
 
         For Each item As String In AllStrings
             If item.IndexOf("]") <> -1 Then
@@ -276,7 +276,7 @@ Public Class CustomData
                                     If metaFormNode IsNot Nothing Then
                                         ' The definition comes from the batch loaded above,
                                         ' matched by name without regard to case.
-                                        Dim formField As Field = GetObjectItem(provider, resultObjectList, fieldName)
+                                        Dim formField As GartaNia.Fundamentals.Model.MetaForms.Field = GetObjectItem(provider, resultObjectList, fieldName)
                                         Select Case formField.Type
                                             Case Enums.Designer.BaseFieldType.DateTime
 

@@ -136,7 +136,7 @@ Public Class File
     ''' A missing file returns False with an empty errorString. errorString is only filled when
     ''' Delete throws.
     ''' </summary>
-    Public Shared Function DeleteFile(fileName As String, ByRef errorString As String) As Boolean
+    Public Shared Function DeleteFile(fileName As String, Optional ByRef errorString As String = Nothing) As Boolean
         errorString = String.Empty
         If Not FileExists(fileName) Then
             Return False

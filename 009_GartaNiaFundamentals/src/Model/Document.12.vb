@@ -118,7 +118,7 @@ Namespace Model
             End If
 
             '4. Der Dateiname darf keine unerlaubten Zeichen enthalten.
-            FixFileName(equation)
+            GartaNia.Fundamentals.Functions.String.FixFileName(equation)
 
             'Setting extension
             Dim fileExtension As String = FixExtension(documentExtension)

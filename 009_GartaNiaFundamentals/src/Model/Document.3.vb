@@ -295,7 +295,7 @@ Partial Public Class Document
         End Get
     End Property
 
-    Public Property NumberSeriesDisplayName(isLoadNumberSerices As Boolean) As String
+    Public Property NumberSeriesDisplayName(Optional isLoadNumberSerices As Boolean = False) As String
         Get
 
             ' An empty cached name counts as not cached, so every read with isLoadNumberSerices =

@@ -713,7 +713,7 @@ Partial Public Class Document
         ' path replaces document.ContentPath, which the caller sees because document is ByRef,
         ' before parts are built and the create call runs.
         If TypeOf provider Is Providers.WebService.Provider AndAlso provider.LoggedUserUsed Then
-            document.ContentPath = UploadContent(provider, uploadFileName, showProgress:=showProgress, progressStringFormat:=progressStringFormat)
+            document.ContentPath = Global.GartaNia.Fundamentals.Model.DocumentContent.UploadContent(provider, uploadFileName, showProgress:=showProgress, progressStringFormat:=progressStringFormat)
         End If
 
         ' Custom data and parts are created for every provider type, and always before the server

@@ -262,7 +262,7 @@ Namespace Model
                 ' flag.
                 Me.EOF = True
             End If
-            Me.Content = StreamFile(fs, Me.StartIndex, length)
+            Me.Content = Global.GartaNia.Fundamentals.Functions.File.StreamFile(fs, Me.StartIndex, length)
             Dim result = Me.Provider.DocumentContent.UploadPackageContent(Me)
             Me.Path = result.Path
             ' The loop advances only through the StartIndex the provider returns. Path and MD5
@@ -279,7 +279,7 @@ Namespace Model
         Private Shared Function TryCreateEmptyDestination(destinationPath As String, ByRef lastError As String) As Boolean
             Dim attempt As Integer = 0
             Do
-                If CreateDocumentFromBytes(destinationPath, New Byte() {}) Then Return True
+                If Global.GartaNia.Fundamentals.Functions.File.CreateDocumentFromBytes(destinationPath, New Byte() {}) Then Return True
                 Thread.Sleep(200)
                 attempt += 1
             Loop While attempt <= 5
@@ -293,7 +293,7 @@ Namespace Model
             End Try
         End Function
 
-        Public Shared Function GetContent(provider As Provider, sourcePath As String, destinationPath As String, showProgress As Action(Of String), hideProgress As Action) As Boolean
+        Public Shared Function GetContent(provider As Provider, sourcePath As String, destinationPath As String, Optional showProgress As Action(Of String) = Nothing, Optional hideProgress As Action = Nothing) As Boolean
             ' An empty destination returns False before any progress is shown.
             If String.IsNullOrEmpty(destinationPath) Then Return False
 
@@ -323,7 +323,7 @@ Namespace Model
                         ' path is set again before each request.
                         dc.Path = sourcePath
                         dc.GetPackageContent()
-                        result = result AndAlso AppendDocumentFromBytes(fs, dc.Content)
+                        result = result AndAlso Global.GartaNia.Fundamentals.Functions.File.AppendDocumentFromBytes(fs, dc.Content)
                     End While
                 End Using
             Else
@@ -338,7 +338,7 @@ Namespace Model
 
             ' Compared against the MD5 from the last chunk reply. A mismatch throws even though
             ' the file is already written.
-            If result AndAlso GetMD5(destinationPath) <> dc.MD5 Then
+            If result AndAlso GartaNia.Fundamentals.Functions.File.GetMD5(destinationPath) <> dc.MD5 Then
                 Throw New Exception("Hashsum of original file is not the same as loaded one")
             End If
 
@@ -394,7 +394,7 @@ Namespace Model
                         End If
 
                         dc.GetPackageContent()
-                        result = result AndAlso AppendDocumentFromBytes(fs, dc.Content)
+                        result = result AndAlso Global.GartaNia.Fundamentals.Functions.File.AppendDocumentFromBytes(fs, dc.Content)
                     End While
                 End Using
             Else
@@ -407,7 +407,7 @@ Namespace Model
                 hideProgress()
             End If
 
-            If result AndAlso GetMD5(destinationPath) <> dc.MD5 Then
+            If result AndAlso GartaNia.Fundamentals.Functions.File.GetMD5(destinationPath) <> dc.MD5 Then
                 Throw New Exception("Hashsum of original file is not the same as loaded one")
             End If
 
@@ -438,7 +438,7 @@ Namespace Model
         Public Shared Function UploadContent(provider As Provider, sourcePath As String, showProgress As Action(Of String), hideProgress As Action, Optional progressStringFormat As String = "{0}") As String
 
             Dim dc = DocumentContent.Create(provider)
-            dc.Size = GetFileSize(sourcePath)
+            dc.Size = Global.GartaNia.Fundamentals.Functions.File.GetFileSize(sourcePath)
             dc.Extension = System.IO.Path.GetExtension(sourcePath)
             ' FileShare.ReadWrite lets other handles keep the file open while it is read.
             Using fs As FileStream = New FileStream(sourcePath, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.ReadWrite, 65536, FileOptions.SequentialScan)
@@ -458,7 +458,7 @@ Namespace Model
                 hideProgress()
             End If
 
-            If (GetMD5(sourcePath) <> dc.MD5) Then
+            If (GartaNia.Fundamentals.Functions.File.GetMD5(sourcePath) <> dc.MD5) Then
                 Throw New Exception("Hashsum of original file is not the same as uploaded one")
             End If
 

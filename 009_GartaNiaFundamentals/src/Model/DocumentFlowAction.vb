@@ -180,12 +180,12 @@ Public Class DocumentFlowAction
     ''' <summary>
     ''' Undefined until a response is recorded.
     ''' </summary>
-    Private _ResponseInterpretation As DocumentFlowResponseType = Enums.DocumentFlowResponseType.Undefined
-    Public Property ResponseInterpretation() As DocumentFlowResponseType
+    Private _ResponseInterpretation As Enums.DocumentFlowResponseType = Enums.DocumentFlowResponseType.Undefined
+    Public Property ResponseInterpretation() As Enums.DocumentFlowResponseType
         Get
             Return _ResponseInterpretation
         End Get
-        Set(ByVal value As DocumentFlowResponseType)
+        Set(ByVal value As Enums.DocumentFlowResponseType)
             _ResponseInterpretation = value
         End Set
     End Property

@@ -136,7 +136,7 @@ Namespace Model
                 End If
 
                 Dim delimiter As String = ""
-                delimiter = Setting.AllSettings(Setting.SettingEnum.FileNamePatternSeparator).Value(Setting.TypeSetting.UserSetting)
+                delimiter = GartaNia.Fundamentals.Model.Settings.AllSettings(Setting.SettingEnum.FileNamePatternSeparator).Value(Setting.TypeSetting.UserSetting)
 
                 Return OUItemNameFormatter.GetFileName(Title, Number, pattern, delimiter)
             End Get
@@ -169,7 +169,7 @@ Namespace Model
 
                 Dim delimiter As String = ""
 
-                delimiter = Setting.AllSettings(Setting.SettingEnum.FileNamePatternSeparator).Value(Setting.TypeSetting.UserSetting)
+                delimiter = GartaNia.Fundamentals.Model.Settings.AllSettings(Setting.SettingEnum.FileNamePatternSeparator).Value(Setting.TypeSetting.UserSetting)
 
                 Return OUItemNameFormatter.GetFileName(title, Number, pattern, delimiter)
             End Get

@@ -188,6 +188,14 @@ Namespace Model
         ''' Reads a list of TItem from xmlString through providerBase (the form some callers use on
         ''' an empty list instance).
         ''' </summary>
+        ''' <summary>
+        ''' The list of TItem held in the child element name of parentElement, read through the
+        ''' provider part; Nothing when there is no such child.
+        ''' </summary>
+        Public Shared Function FromXml(Of TItem)(ByVal providerBase As Providers.ProviderBase(Of TItem), ByVal parentElement As System.Xml.XmlElement, ByVal name As String) As GartaNiaObjectList(Of TItem)
+            Return GartaNiaObjectList(Of TItem).FromXml(providerBase, parentElement, name)
+        End Function
+
         Public Shared Function FromXmlString(Of TItem)(ByVal providerBase As Providers.ProviderBase(Of TItem), ByVal xmlString As String) As GartaNiaObjectList(Of TItem)
             Return GartaNiaObjectList(Of TItem).FromXmlString(providerBase, xmlString)
         End Function
@@ -210,6 +218,23 @@ Namespace Model
                 If value IsNot Nothing AndAlso System.Convert.ToInt32(value) = id Then Return True
             Next
             Return False
+        End Function
+
+        ''' <summary>
+        ''' The ids of the items (as ContainsId finds them) joined by Functions.String.LIST_IDS_DELIMITER,
+        ''' the form the stored procedures take id lists in; items without an id are left out.
+        ''' </summary>
+        Public Function GetIdsToString() As String
+            Dim ids As New List(Of String)
+            Dim idProperty As System.Reflection.PropertyInfo = Nothing
+            For Each item As T In Me
+                If item Is Nothing Then Continue For
+                If idProperty Is Nothing OrElse Not idProperty.DeclaringType.IsInstanceOfType(item) Then idProperty = GetIdProperty(item.GetType())
+                If idProperty Is Nothing Then Continue For
+                Dim value As Object = idProperty.GetValue(item, Nothing)
+                If value IsNot Nothing Then ids.Add(System.Convert.ToInt32(value).ToString(Globalization.CultureInfo.InvariantCulture))
+            Next
+            Return String.Join(Functions.String.LIST_IDS_DELIMITER, ids)
         End Function
 
         Private Shared Function GetIdProperty(ByVal itemType As Type) As System.Reflection.PropertyInfo

@@ -33,6 +33,40 @@ Namespace Model
         Public Property FolderType As FolderTypes
         Public Property TemplateCount As Integer
 
+        ''' <summary>
+        ''' The label key of the folder's name, as ArchiveFolder.FolderName gives it for the same
+        ''' date range; Nothing for an unlisted FolderType.
+        ''' </summary>
+        Public ReadOnly Property FolderName As String
+            Get
+                Select Case Me.FolderType
+                    Case FolderTypes.Archive : Return "@RecycleBin_Arcive"
+                    Case FolderTypes.LastMonth : Return "@RecycleBin_LastMonth"
+                    Case FolderTypes.LastWeek : Return "@RecycleBin_LastWeek"
+                    Case FolderTypes.LastYear : Return "@RecycleBin_Lastyear"
+                    Case FolderTypes.ThisMonth : Return "@RecycleBin_ThisMonth"
+                    Case FolderTypes.ThisWeek : Return "@RecycleBin_ThisWeek"
+                    Case FolderTypes.ThisYear : Return "@RecycleBin_ThisYear"
+                    Case FolderTypes.Today : Return "@RecycleBin_Today"
+                    Case FolderTypes.Yesterday : Return "@RecycleBin_Yesterday"
+                End Select
+                Return Nothing
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' The label key after the count: none for 0, the singular for 1, else the plural.
+        ''' </summary>
+        Public ReadOnly Property TemplateSuffix As String
+            Get
+                Select Case Me.TemplateCount
+                    Case 0 : Return ""
+                    Case 1 : Return "@General_Template"
+                    Case Else : Return "@General_Templates"
+                End Select
+            End Get
+        End Property
+
         Public Shared Function Create(ByVal provider As Provider) As TemplateArchiveFolder
             If provider Is Nothing Then Throw New ArgumentNullException("provider")
             Return New TemplateArchiveFolder(provider)

@@ -91,7 +91,7 @@ Namespace WebService
 			If Me.Parameters(name.ToLower) Is Nothing Then
 				Throw New ArgumentException("Missing argument in web service call.", name)
 			End If
-			Return Empty2Long(Me.Parameters(name.ToLower), 0)
+			Return Global.GartaNia.Fundamentals.Database.General.Empty2Long(Me.Parameters(name.ToLower), 0)
 
 		End Function
 
@@ -99,7 +99,7 @@ Namespace WebService
 			If Me.Parameters(name.ToLower) Is Nothing Then
 				Throw New ArgumentException("Missing argument in web service call.", name)
 			End If
-			Return Empty2DateTime(Me.Parameters(name.ToLower), DateTime.MinValue)
+			Return Global.GartaNia.Fundamentals.Database.General.Empty2DateTime(Me.Parameters(name.ToLower), DateTime.MinValue)
 		End Function
 
 		Public Function Contains(ByVal name As String) As Boolean

@@ -852,7 +852,7 @@ Public Class Icon
         If TypeOf provider Is Providers.Offline.Provider Then
             iconEditedDate = provider.Icon.GetLastEditedDate()
         Else
-            iconEditedDate = ParseString(Setting.AllSettings(Setting.SettingEnum.IconLastEditedDate).Value(TypeSetting.UserSetting), 0)
+            iconEditedDate = Global.GartaNia.Fundamentals.Functions.Double.ParseString(GartaNia.Fundamentals.Model.Settings.AllSettings(Setting.SettingEnum.IconLastEditedDate).Value(GartaNia.Fundamentals.Model.Setting.TypeSetting.UserSetting), 0)
         End If
         Return iconEditedDate
     End Function

@@ -830,7 +830,7 @@ Namespace Model.Log
         End Function
 
 
-        Public Shared Function GetLogEntryDataString(valueName As String, prevValue As String, currValue As String) As String
+        Public Shared Function GetLogEntryDataString(valueName As String, Optional prevValue As String = "", Optional currValue As String = "") As String
             ' ChrW(2) separates name, previous value and current value.
             ' GetLogEntryDataString("Title", "Old", "New") gives "Title" & ChrW(2) & "Old" &
             ' ChrW(2) & "New". A value that itself contains ChrW(1) or ChrW(2) cannot be told

@@ -36,7 +36,7 @@ Namespace Model.Merge
                     If mergeFieldData.MergeFieldPartType <> Model.MicrosoftOfficeProperty.PartType.None Then
                         Select Case mergeFieldData.MergeFieldPartType
                             Case Model.MicrosoftOfficeProperty.PartType.Accounts
-                                If part.PartTableId = CommonEnums.TableId.Company OrElse part.PartTableId = CommonEnums.TableId.Account OrElse part.PartTableId = CommonEnums.TableId.Person Then
+                                If part.PartTableId = Enums.TableId.Company OrElse part.PartTableId = Enums.TableId.Account OrElse part.PartTableId = Enums.TableId.Person Then
                                     selectedParts.Add(part)
                                 Else
                                     Continue For

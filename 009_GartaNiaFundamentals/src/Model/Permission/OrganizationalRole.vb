@@ -34,9 +34,9 @@ Public NotInheritable Class OrganizationalRole
     ''' </summary>
     Public Shared ReadOnly Property Related_role_for_responsible_Id() As Integer
         Get
-            If SharedProvider Is Nothing Then Return -1
+            If Global.GartaNia.Fundamentals.Model.Settings.SharedProvider Is Nothing Then Return -1
 
-            Return AllSettings(SettingEnum.Related_role_for_responsible).Value(TypeSetting.UserSetting)
+            Return Global.GartaNia.Fundamentals.Model.Settings.AllSettings(SettingEnum.Related_role_for_responsible).Value(TypeSetting.UserSetting)
         End Get
     End Property
     Public Shared Function LoadAll(currentProvider As Provider) As GartaNiaObjectList(Of OrganizationalRole)

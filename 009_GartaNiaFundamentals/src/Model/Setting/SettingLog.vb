@@ -16,6 +16,8 @@ Namespace Model.Setting
         End Sub
 
         Public Property RowNumber As Integer
+        Public Property Setting As SettingEnum
+        Public Property ActionId As Model.Log.LogEntry.ActionType
         Public Property Changed As Date
         Public Property ChangedBy As Integer
         Public Property ChangedBy_Name As String

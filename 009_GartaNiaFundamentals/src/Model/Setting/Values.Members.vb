@@ -12,6 +12,11 @@ Namespace Model.Setting
             Allow = GartaNia.Fundamentals.Model.License.SettingLicenseDependence.ActionOfSetting.LoadFromDB
         End Enum
 
+        ''' <summary>The settings (ids 425, 427 and 428) that say whether a document's contact, user and role parts are copied to its parent file.</summary>
+        Private Const SETTINGID_COPY_PARTS_TO_PARENT As SettingEnum = CType(425, SettingEnum)
+        Private Const SETTINGID_COPY_PARTS_TO_PARENT_User As SettingEnum = CType(427, SettingEnum)
+        Private Const SETTINGID_COPY_PARTS_TO_PARENT_UserGroup As SettingEnum = CType(428, SettingEnum)
+
         ''' <summary>
         ''' The value of the setting from the loaded settings (Settings.AllSettings); Nothing when
         ''' the setting is obsolete.

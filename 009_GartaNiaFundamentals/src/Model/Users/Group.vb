@@ -48,6 +48,8 @@ Public Class Group
     ''' Members load on first read, by the GroupId current at that moment, and are then cached. Set
     ''' GroupId before the first read. Assigning Nothing makes the next read load again.
     ''' </summary>
+    Private _Users As GartaNiaObjectList(Of User)
+
     Public Property Users As GartaNiaObjectList(Of User)
         Get
             If (_Users Is Nothing) Then

@@ -139,6 +139,8 @@ Namespace Model.LicenseManager.Reporting
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Property ParameterName As String
+    ''' <summary>The value the parameter starts with; a data-source parameter keeps its expression here.</summary>
+    Public Property DefaultValue As Object
     Public Property ParameterControlId As String
     ''' <summary>
     ''' Holds the original node of the parameter

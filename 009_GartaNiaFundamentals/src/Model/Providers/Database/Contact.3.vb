@@ -186,7 +186,7 @@ Namespace Model.Providers.Database
             Try
                 ' Debug tracking is wrapped in an empty Catch, so a failure in it never stops or
                 ' alters the search.
-                If Debug_CheckExistsDebugFile("DEBUG_111219.txt") Then
+                If GartaNia.Fundamentals.Model.General.Debug_CheckExistsDebugFile("DEBUG_111219.txt") Then
                     Debug_TrackSearchParameters(searchFor, searchPreferences, searchFilter, tableId, contactTypeId, letter, additionalContactId, totalContactsInList, totalContactsInLetter, visibleContactsInList, visibleContactsInLetter, searchSource,
                                                 getNextCount, loadEmailAddresses, parentContactId, loadRelatedContacts, bothWays, checkPermissions, canViewDisabledContacts, explorerViewType, cvrString, cprString, searchUsingCPRService, onlyWithGeometry, explorerViewId, dateFormat, timeFormat, localOffsetHoursSummer, cultureName, loadParts, searchStrongTableIdFilter, maxCountInResult)
                 End If
@@ -366,7 +366,7 @@ Namespace Model.Providers.Database
             EnsureParentCompaniesAreLoaded(contacts)
 
             Try
-                If Debug_CheckExistsDebugFile("DEBUG_111219.txt") Then
+                If GartaNia.Fundamentals.Model.General.Debug_CheckExistsDebugFile("DEBUG_111219.txt") Then
                     If contacts Is Nothing = False Then
                         Dim totalCount As Integer = 0
                         Dim companyCount As Integer = 0
@@ -382,7 +382,7 @@ Namespace Model.Providers.Database
                                 End Select
                             End If
                         Next
-                        Debug_CheckExistsDebugFileAndTrackToIt("Result of +++ search contacts +++: " & totalCount.ToString & " (companies: " & companyCount.ToString & ", persons: " & personCount.ToString & ")", "DEBUG_111219.txt")
+                        GartaNia.Fundamentals.Model.General.Debug_CheckExistsDebugFileAndTrackToIt("Result of +++ search contacts +++: " & totalCount.ToString & " (companies: " & companyCount.ToString & ", persons: " & personCount.ToString & ")", "DEBUG_111219.txt")
                     End If
                 End If
             Catch ex As Exception

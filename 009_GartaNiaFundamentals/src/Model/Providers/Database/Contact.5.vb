@@ -44,7 +44,7 @@ Namespace Model.Providers.Database
                 cmd.Parameters.Add("@lastEditedBy", SqlDbType.Int).Value = DatabaseProvider.UserId
                 ' The value goes into an Xml parameter, which rejects characters that are not
                 ' allowed in XML, so they are stripped first.
-                cmd.Parameters.Add("@customdata", SqlDbType.Xml).Value = RemoveIllegalXMLChars(contact.CustomData)
+                cmd.Parameters.Add("@customdata", SqlDbType.Xml).Value = GartaNia.Fundamentals.Functions.String.RemoveIllegalXMLChars(contact.CustomData)
                 cmd.Parameters.Add("@discardAnotherUserChanges", SqlDbType.Bit).Value = discardAnotherUserChanges
 
                 ' Non-person contacts still send both name parameters, as empty strings, so the

@@ -76,8 +76,8 @@ Namespace Model.Providers.Database
         ''' is absent or holds another value type.
         ''' </summary>
         Private Function GetRemoveGarbageSorting() As Boolean
-            Dim RemoveGarbageSortingName = CommonEnums.SettingEnum.RemoveGarbageSortingName
-            Dim setting = AllSettings.Item(RemoveGarbageSortingName)
+            Dim RemoveGarbageSortingName = GartaNia.Fundamentals.Model.Setting.SettingEnum.RemoveGarbageSortingName
+            Dim setting = GartaNia.Fundamentals.Model.Settings.AllSettings(RemoveGarbageSortingName)
             Dim DropDownSetting = CType(setting.Value, GartaNia.Fundamentals.Model.Setting.DropDownValueNew)
             Dim OrderByValue = CType(DropDownSetting(GartaNia.Fundamentals.Model.Setting.TypeSetting.UserSetting), GartaNia.Fundamentals.Model.Setting.SettingDropDownItemNew)
             Return OrderByValue = SettingDropDownItemNew.Yes

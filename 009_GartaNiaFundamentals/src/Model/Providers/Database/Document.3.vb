@@ -370,7 +370,7 @@ Namespace Model.Providers.Database
                 .MailListId = dr.MailListId
                 ' Rows with no version id (0 or less) leave LatestVersion unset.
                 If dr.DocumentVersionId > 0 Then
-                    .LatestVersion = New DocumentVersion(DatabaseProvider)
+                    .LatestVersion = New GartaNia.Fundamentals.Model.DocumentVersion(DatabaseProvider)
                     With .LatestVersion
                         .Id = dr.DocumentVersionId
                         .Guid = dr.vGUID
@@ -396,7 +396,7 @@ Namespace Model.Providers.Database
                 .Description = dr.Description
                 .PathToPreview = dr.PathToPreview
                 .PathToThumbnail = dr.PathToThumbnail
-                Dim test As DocumentVersion = .ActiveVersion
+                Dim test As GartaNia.Fundamentals.Model.DocumentVersion = .ActiveVersion
 
                 ' Each matching row costs one extra document load from the database, to look at
                 ' the parent document.
@@ -512,7 +512,7 @@ Namespace Model.Providers.Database
             ObjectData.LinkType = CType(dr.LinkType, LinkType)
             ObjectData.MailListId = dr.MailListId
             ' A new version object is always attached, even when the row has no version data.
-            ObjectData.ActiveVersion = New DocumentVersion(DatabaseProvider)
+            ObjectData.ActiveVersion = New GartaNia.Fundamentals.Model.DocumentVersion(DatabaseProvider)
             With ObjectData
                 .ActiveVersion.MajorVersion = dr.MajorVersion
                 .ActiveVersion.MinorVersion = dr.MinorVersion

@@ -655,7 +655,7 @@ Namespace Model.Providers.Database
         ''' Returns one Note per relation row for the file, or an empty list if the file has none.
         ''' </summary>
         Public Overrides Function LoadNoteIdByPACFileId(fileId As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Note)
-            Dim objectList As New GartaNiaObjectList(Of Note)
+            Dim objectList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Note)
             Dim objectData As GartaNia.Fundamentals.Model.Note
             Dim dr As NoteByPACFileIdLoad = Nothing
             Try

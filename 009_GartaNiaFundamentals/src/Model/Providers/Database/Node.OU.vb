@@ -277,7 +277,7 @@ Namespace Model.Providers.Database
 
           ' The column view is updated only after every row has been read, so it sees the complete
           ' level.
-          UpdateColumnViewProperty(lvec, Me.DatabaseProvider)
+          Global.GartaNia.Fundamentals.Functions.NodeBase.UpdateColumnViewProperty(lvec, Me.DatabaseProvider)
 
           
           Dim sortingType As SettingDropDownItemNew = DirectCast(GartaNia.Fundamentals.Model.Setting.Setting.LoadBySettingId(Me.DatabaseProvider, SettingEnum.EmailClientSortingID), DropDownValueNew)(TypeSetting.UserSetting)

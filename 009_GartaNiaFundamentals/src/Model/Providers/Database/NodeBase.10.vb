@@ -476,11 +476,11 @@ Partial Public Class NodeBase
     Private Function NoteTypeNode_LoadTreeLevel(parentId As Integer, parentType As NodeType, treeType As TreeType) As GartaNiaObjectList(Of Model.Nodes.NodeBase)
         Dim noteTypeList As GartaNiaObjectList(Of Model.Nodes.NodeBase) = New GartaNiaObjectList(Of Model.Nodes.NodeBase)()
 
-        Dim loadedNoteTypeList As GartaNiaObjectList(Of NoteType) = GartaNia.Fundamentals.Model.NoteType.LoadAll(DatabaseProvider)
+        Dim loadedNoteTypeList As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.NoteType) = GartaNia.Fundamentals.Model.NoteType.LoadAll(DatabaseProvider)
 
         ' A Nothing or empty result gives an empty list.
         If loadedNoteTypeList IsNot Nothing AndAlso loadedNoteTypeList.Count > 0 Then
-            For Each loadedNoteType As NoteType In loadedNoteTypeList
+            For Each loadedNoteType As GartaNia.Fundamentals.Model.NoteType In loadedNoteTypeList
                 noteTypeList.Add(Model.Nodes.NoteTypeNode.Create(loadedNoteType))
             Next
         End If
@@ -525,7 +525,7 @@ Partial Public Class NodeBase
                     activitiesList.Add(templateNode)
 
                 Case VirtualNodeType.NumberSeriesDocument
-                    Dim loadedNumberSeriesList As GartaNiaObjectList(Of NumberSeries) = DatabaseProvider.NumberSeries.LoadByType(GartaNia.Fundamentals.Model.NumberSeries.NumberSeriesType.Document)
+                    Dim loadedNumberSeriesList As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.NumberSeries) = DatabaseProvider.NumberSeries.LoadByType(GartaNia.Fundamentals.Model.NumberSeries.NumberSeriesType.Document)
 
                     For Each numberSerie As GartaNia.Fundamentals.Model.NumberSeries In loadedNumberSeriesList
                         Dim numberSeriesNode As Model.Nodes.NumberSeriesNode = New Model.Nodes.NumberSeriesNode(DatabaseProvider)
@@ -543,7 +543,7 @@ Partial Public Class NodeBase
                         activitiesList.Add(numberSeriesNode)
                     Next
                 Case VirtualNodeType.NumberSeriesFile
-                    Dim loadedNumberSeriesList As GartaNiaObjectList(Of NumberSeries) = DatabaseProvider.NumberSeries.LoadByType(GartaNia.Fundamentals.Model.NumberSeries.NumberSeriesType.File)
+                    Dim loadedNumberSeriesList As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.NumberSeries) = DatabaseProvider.NumberSeries.LoadByType(GartaNia.Fundamentals.Model.NumberSeries.NumberSeriesType.File)
 
                     For Each numberSerie As GartaNia.Fundamentals.Model.NumberSeries In loadedNumberSeriesList
                         Dim numberSeriesNode As Model.Nodes.NumberSeriesNode = New Model.Nodes.NumberSeriesNode(DatabaseProvider)
@@ -557,7 +557,7 @@ Partial Public Class NodeBase
                         activitiesList.Add(numberSeriesNode)
                     Next
                 Case VirtualNodeType.NumberSeriesTemplate
-                    Dim loadedNumberSeriesList As GartaNiaObjectList(Of NumberSeries) = DatabaseProvider.NumberSeries.LoadByType(GartaNia.Fundamentals.Model.NumberSeries.NumberSeriesType.Template)
+                    Dim loadedNumberSeriesList As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.NumberSeries) = DatabaseProvider.NumberSeries.LoadByType(GartaNia.Fundamentals.Model.NumberSeries.NumberSeriesType.Template)
 
                     For Each numberSerie As GartaNia.Fundamentals.Model.NumberSeries In loadedNumberSeriesList
                         Dim numberSeriesNode As Model.Nodes.NumberSeriesNode = New Model.Nodes.NumberSeriesNode(DatabaseProvider)

@@ -257,8 +257,8 @@ Partial Public Class NodeBase
     Private Function OU_LoadArchieveFolders(parentId As Integer) As GartaNiaObjectList(Of Model.Nodes.NodeBase)
         Dim result As New GartaNiaObjectList(Of Model.Nodes.NodeBase)
 
-        Dim folders As GartaNiaDictionary(Of GartaNia.Fundamentals.Model.ArchiveFolder.FolderTypes, ArchiveFolder) = DatabaseProvider.ArchiveFolder.LoadFolders()
-        For Each kvp As KeyValuePair(Of GartaNia.Fundamentals.Model.ArchiveFolder.FolderTypes, ArchiveFolder) In folders
+        Dim folders As GartaNiaDictionary(Of GartaNia.Fundamentals.Model.ArchiveFolder.FolderTypes, GartaNia.Fundamentals.Model.ArchiveFolder) = DatabaseProvider.ArchiveFolder.LoadFolders()
+        For Each kvp As KeyValuePair(Of GartaNia.Fundamentals.Model.ArchiveFolder.FolderTypes, GartaNia.Fundamentals.Model.ArchiveFolder) In folders
             Dim folderNode As New ArchiveFolderNode(DatabaseProvider)
             With folderNode
                 ' The Id is the folder type's enum value, not a database record id. Expanding or
@@ -291,8 +291,8 @@ Partial Public Class NodeBase
     Private Function OU_LoadAutomaticDiscardingArchieveFolders(parentId As Integer) As GartaNiaObjectList(Of Model.Nodes.NodeBase)
         Dim result As New GartaNiaObjectList(Of Model.Nodes.NodeBase)
 
-        Dim folders As GartaNiaDictionary(Of GartaNia.Fundamentals.Model.AutomaticDiscardingArchiveFolder.FolderTypes, AutomaticDiscardingArchiveFolder) = DatabaseProvider.AutomaticDiscardingArchiveFolder.LoadFolders()
-        For Each kvp As KeyValuePair(Of GartaNia.Fundamentals.Model.AutomaticDiscardingArchiveFolder.FolderTypes, AutomaticDiscardingArchiveFolder) In folders
+        Dim folders As GartaNiaDictionary(Of GartaNia.Fundamentals.Model.AutomaticDiscardingArchiveFolder.FolderTypes, GartaNia.Fundamentals.Model.AutomaticDiscardingArchiveFolder) = DatabaseProvider.AutomaticDiscardingArchiveFolder.LoadFolders()
+        For Each kvp As KeyValuePair(Of GartaNia.Fundamentals.Model.AutomaticDiscardingArchiveFolder.FolderTypes, GartaNia.Fundamentals.Model.AutomaticDiscardingArchiveFolder) In folders
 
             Dim folderNode As New AutomaticDiscardingArchiveFolderNode(DatabaseProvider)
             With folderNode

@@ -569,9 +569,9 @@ Namespace Model.Providers.Database
         ''' </summary>
         Private Function Template_LoadRecycleBin(ByVal parentId As Integer, ByVal parentType As NodeType) As GartaNiaObjectList(Of Model.Nodes.NodeBase)
             Dim currentFolders As GartaNiaObjectList(Of Model.Nodes.NodeBase) = New GartaNiaObjectList(Of Model.Nodes.NodeBase)
-            Dim templateArchiveFolders As GartaNiaDictionary(Of GartaNia.Fundamentals.Model.TemplateArchiveFolder.FolderTypes, TemplateArchiveFolder) = DatabaseProvider.TemplateArchiveFolder.LoadFolders
+            Dim templateArchiveFolders As GartaNiaDictionary(Of GartaNia.Fundamentals.Model.TemplateArchiveFolder.FolderTypes, GartaNia.Fundamentals.Model.TemplateArchiveFolder) = DatabaseProvider.TemplateArchiveFolder.LoadFolders
 
-            For Each archiveFolderEntry As KeyValuePair(Of GartaNia.Fundamentals.Model.TemplateArchiveFolder.FolderTypes, TemplateArchiveFolder) In templateArchiveFolders
+            For Each archiveFolderEntry As KeyValuePair(Of GartaNia.Fundamentals.Model.TemplateArchiveFolder.FolderTypes, GartaNia.Fundamentals.Model.TemplateArchiveFolder) In templateArchiveFolders
                 Dim currentFolderNode As TemplateArchiveFolderNode = New TemplateArchiveFolderNode(DatabaseProvider)
 
                 With currentFolderNode

@@ -29,7 +29,7 @@ Namespace Model.Providers.Database
         ''' </summary>
         Private Overloads Sub FillProperties(ByRef ObjectData As HierarchyItem, dr As OrganizationHierachy_LoadAutomaticDiscardingArchieveItemsByParent, ByVal fillItemCount As Boolean)
             If dr.NodeType = 3 Then
-                ObjectData = New File(DatabaseProvider)
+                ObjectData = New HierachyItems.Organization.File(DatabaseProvider)
 
                 With DirectCast(ObjectData, Organization.File)
                     .Id = dr.Id
@@ -160,7 +160,7 @@ Namespace Model.Providers.Database
 
                 End With
             ElseIf dr.NodeType = 5 Then
-                ObjectData = New Document(DatabaseProvider)
+                ObjectData = New HierachyItems.Organization.Document(DatabaseProvider)
 
                 With DirectCast(ObjectData, Organization.Document)
                     .Id = dr.Id

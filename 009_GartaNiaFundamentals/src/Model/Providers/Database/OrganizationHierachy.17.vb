@@ -408,7 +408,7 @@ Namespace Model.Providers.Database
             command.Parameters.Add("@parentId", SqlDbType.Int).Value = parentId
             ' The procedure receives the value returned by NodeTypeToAgendaCommitteeChild, not
             ' parentType itself. Every other loader here sends the type unchanged.
-            command.Parameters.Add("@parentType", SqlDbType.Int).Value = NodeTypeToAgendaCommitteeChild(parentType)
+            command.Parameters.Add("@parentType", SqlDbType.Int).Value = Global.GartaNia.Fundamentals.Enums.Convert.NodeTypeToAgendaCommitteeChild(parentType)
             command.Parameters.Add("@userId", SqlDbType.Int).Value = DatabaseProvider.UserId
             command.Parameters.Add("@viewId", SqlDbType.Int).Value = viewId
             command.Parameters.Add("@nextNodeId", SqlDbType.Int).Value = nextNodeId

@@ -114,8 +114,8 @@ Namespace Model.Providers.Database
                             ' is replaced by the label of its date period. Names that do not parse
                             ' are left unchanged.
                             If Date.TryParse(DirectCast(documentItem, Organization.Document).EmailGroupName, d) Then
-                                Dim emailGroupDatePeriod As EmailGroupDatePeriod = DateToEmailGroupDatePeriod(d)
-                                DirectCast(documentItem, Organization.Document).EmailGroupName = EmailGroupDatePeriodToString(emailGroupDatePeriod, Me.DatabaseProvider)
+                                Dim emailGroupDatePeriod As EmailGroupDatePeriod = GartaNia.Fundamentals.Functions.DateTime.DateToEmailGroupDatePeriod(d)
+                                DirectCast(documentItem, Organization.Document).EmailGroupName = GartaNia.Fundamentals.Functions.DateTime.EmailGroupDatePeriodToString(emailGroupDatePeriod, Me.DatabaseProvider)
                             End If
                         Next
                     End If
@@ -308,8 +308,8 @@ Namespace Model.Providers.Database
                         If Me.DatabaseProvider.CurrentUser IsNot Nothing Then userId = Me.DatabaseProvider.CurrentUser.UserId
                         For Each documentItem As HierarchyItem In documentList
                             If Date.TryParse(DirectCast(documentItem, Organization.Document).EmailGroupName, d) Then
-                                Dim emailGroupDatePeriod As EmailGroupDatePeriod = DateToEmailGroupDatePeriod(d)
-                                DirectCast(documentItem, Organization.Document).EmailGroupName = EmailGroupDatePeriodToString(emailGroupDatePeriod, Me.DatabaseProvider)
+                                Dim emailGroupDatePeriod As EmailGroupDatePeriod = GartaNia.Fundamentals.Functions.DateTime.DateToEmailGroupDatePeriod(d)
+                                DirectCast(documentItem, Organization.Document).EmailGroupName = GartaNia.Fundamentals.Functions.DateTime.EmailGroupDatePeriodToString(emailGroupDatePeriod, Me.DatabaseProvider)
                             End If
                         Next
 
@@ -408,8 +408,8 @@ Namespace Model.Providers.Database
                         If Me.DatabaseProvider.CurrentUser IsNot Nothing Then userId = Me.DatabaseProvider.CurrentUser.UserId
                         For Each documentItem As HierarchyItem In documentList
                             If Date.TryParse(DirectCast(documentItem, Organization.Document).EmailGroupName, d) Then
-                                Dim emailGroupDatePeriod As EmailGroupDatePeriod = DateToEmailGroupDatePeriod(d)
-                                DirectCast(documentItem, Organization.Document).EmailGroupName = EmailGroupDatePeriodToString(emailGroupDatePeriod, Me.DatabaseProvider)
+                                Dim emailGroupDatePeriod As EmailGroupDatePeriod = GartaNia.Fundamentals.Functions.DateTime.DateToEmailGroupDatePeriod(d)
+                                DirectCast(documentItem, Organization.Document).EmailGroupName = GartaNia.Fundamentals.Functions.DateTime.EmailGroupDatePeriodToString(emailGroupDatePeriod, Me.DatabaseProvider)
                             End If
                         Next
 

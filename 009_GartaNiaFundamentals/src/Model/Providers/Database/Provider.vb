@@ -4185,6 +4185,7 @@ Namespace Model.Providers.Database
         ''' in GetOrdinal and read by ordinal for each row.
         ''' </summary>
         Friend MustInherit Class StoredProcedureWrapperBase
+            Implements IDisposable
             Protected GartaNiaDB As GartaNiaDb
             ''' <summary>
             ''' The reader is assigned before GetOrdinal runs, so GetOrdinal can already resolve
@@ -4220,6 +4221,13 @@ Namespace Model.Providers.Database
             ''' </summary>
             Public Sub Close()
                 If GartaNiaDB IsNot Nothing Then GartaNiaDB.Close()
+            End Sub
+
+            ''' <summary>
+            ''' Closes the reader, as Close does, so that a wrapper can stand in a Using block.
+            ''' </summary>
+            Public Sub Dispose() Implements IDisposable.Dispose
+                Close()
             End Sub
 
             ''' <summary>

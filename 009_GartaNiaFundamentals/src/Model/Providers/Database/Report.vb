@@ -296,7 +296,7 @@ Namespace Model.Providers.Database
                     sqlCommand.Parameters.Add("@Active", SqlDbType.Bit).Value = .Active
                     sqlCommand.Parameters.Add("@GenerateAtStartup", SqlDbType.Bit).Value = .GenerateAtStartup
                     sqlCommand.Parameters.Add("@ObjectDependent", SqlDbType.Bit).Value = .ObjectDependent
-                    sqlCommand.Parameters.Add("@Created", SqlDbType.DateTime).Value = GetSqlDateOrDBNull(.Created)
+                    sqlCommand.Parameters.Add("@Created", SqlDbType.DateTime).Value = GartaNia.Fundamentals.Functions.DateTime.GetSqlDateOrDBNull(.Created)
                     ' The object's LastEdited is never sent. This parameter is always NULL.
                     sqlCommand.Parameters.Add("@LastEdited", SqlDbType.DateTime).Value = DBNull.Value
                     ' Only Nothing becomes NULL. An empty string is sent as an empty NVARCHAR

@@ -382,7 +382,7 @@ Namespace Model.Providers.Database
                 ' A version id of zero or less means the row has no version data, and
                 ' LatestVersion is left as the new Document has it.
                 If dr.DocumentVersionId > 0 Then
-                    .LatestVersion = New DocumentVersion(DatabaseProvider)
+                    .LatestVersion = New GartaNia.Fundamentals.Model.DocumentVersion(DatabaseProvider)
 
                     With .LatestVersion
                         .Id = dr.DocumentVersionId
@@ -701,7 +701,7 @@ Namespace Model.Providers.Database
             ' The description also goes through FixSearchTitle, so it must not be Nothing either.
             FixSearchTitle(searchDescription)
 
-            Dim noiseList As GartaNiaObjectList(Of DtSearchNoiseList) = GartaNia.Fundamentals.Model.dtSearch.DtSearchNoiseList.LoadAll(provider)
+            Dim noiseList As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.dtSearch.DtSearchNoiseList) = GartaNia.Fundamentals.Model.dtSearch.DtSearchNoiseList.LoadAll(provider)
 
             ' Only noise entries for the tables being searched are handed to the filter.
             ' FILE_FOLDER entries are kept when either file folders or OU folders are searched,

@@ -326,13 +326,13 @@ Namespace Model.Providers.Database
 
             Public ReadOnly Property FeatureWeek() As Integer
                 Get
-                    Return _FeatureWeek.GetInteger()
+                    Return GetInteger(_FeatureWeek)
                 End Get
             End Property
 
             Public ReadOnly Property FeatureCount() As Integer
                 Get
-                    Return _FeatureCount.GetInteger()
+                    Return GetInteger(_FeatureCount)
                 End Get
             End Property
 
@@ -340,7 +340,7 @@ Namespace Model.Providers.Database
                 Get
                     ' The integer is converted to FeatureEnum without a range check, so unknown
                     ' ids pass through as raw values.
-                    Return _FeatureId.GetInteger()
+                    Return GetInteger(_FeatureId)
                 End Get
             End Property
         End Class

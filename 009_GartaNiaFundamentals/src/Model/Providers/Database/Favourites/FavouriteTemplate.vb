@@ -103,7 +103,7 @@ Public Class FavouriteTemplate
 
         Public ReadOnly Property TemplateId() As Integer
             Get
-                Return _TemplateId.GetInteger()
+                Return GetInteger(_TemplateId)
             End Get
         End Property
     End Class

@@ -209,18 +209,18 @@ Public Class WebMenuDesign
 			' A new design gets the current UTC time and the provider's current user as its
 			' creation stamp. An existing design sends its stored Created and CreatedBy back, so
 			' an edit never moves the creation stamp.
-			.Add("@Created", SqlDbType.DateTime).Value = If(WebMenuDesign.WebMenuDesignId = 0, Date.UtcNow, GetSqlDateOrDBNull(WebMenuDesign.Created))
+			.Add("@Created", SqlDbType.DateTime).Value = If(WebMenuDesign.WebMenuDesignId = 0, Date.UtcNow, GartaNia.Fundamentals.Functions.DateTime.GetSqlDateOrDBNull(WebMenuDesign.Created))
 			.Add("@CreatedBy", SqlDbType.Int).Value = If(WebMenuDesign.WebMenuDesignId = 0, DatabaseProvider.UserId, WebMenuDesign.CreatedBy)
 			' The edit stamp works the other way round. An existing design gets the current UTC
 			' time and user. A new one sends whatever LastEdited and LastEditedBy the object
 			' already holds, through the same DBNull helpers.
-			.Add("@LastEdited", SqlDbType.DateTime).Value = If(WebMenuDesign.WebMenuDesignId = 0, GetSqlDateOrDBNull(WebMenuDesign.LastEdited), Date.UtcNow)
-			.Add("@LastEditedBy", SqlDbType.Int).Value = If(WebMenuDesign.WebMenuDesignId = 0, GetIntegerOrDBNull(WebMenuDesign.LastEditedBy), CType(DatabaseProvider.UserId, Object))
-			.Add("@ParentId", SqlDbType.Int).Value = GetIntegerOrDBNull(WebMenuDesign.ParentId)
+			.Add("@LastEdited", SqlDbType.DateTime).Value = If(WebMenuDesign.WebMenuDesignId = 0, GartaNia.Fundamentals.Functions.DateTime.GetSqlDateOrDBNull(WebMenuDesign.LastEdited), Date.UtcNow)
+			.Add("@LastEditedBy", SqlDbType.Int).Value = If(WebMenuDesign.WebMenuDesignId = 0, GartaNia.Fundamentals.Functions.Integer.GetIntegerOrDBNull(WebMenuDesign.LastEditedBy), CType(DatabaseProvider.UserId, Object))
+			.Add("@ParentId", SqlDbType.Int).Value = GartaNia.Fundamentals.Functions.Integer.GetIntegerOrDBNull(WebMenuDesign.ParentId)
 			.Add("@ShowMenuOnHover", SqlDbType.Bit).Value = WebMenuDesign.ShowMenuOnHover
 			.Add("@Draft", SqlDbType.Bit).Value = WebMenuDesign.Draft
-			.Add("@ParentWebMenuDesignId", SqlDbType.Int).Value = GetIntegerOrDBNull(WebMenuDesign.ParentWebMenuDesignId)
-			.Add("@WebStyleSheetId", SqlDbType.Int).Value = GetIntegerOrDBNull(WebMenuDesign.WebStyleSheetId)
+			.Add("@ParentWebMenuDesignId", SqlDbType.Int).Value = GartaNia.Fundamentals.Functions.Integer.GetIntegerOrDBNull(WebMenuDesign.ParentWebMenuDesignId)
+			.Add("@WebStyleSheetId", SqlDbType.Int).Value = GartaNia.Fundamentals.Functions.Integer.GetIntegerOrDBNull(WebMenuDesign.WebStyleSheetId)
 			' The procedure's return value lands in this parameter. It is filled only once
 			' ExecuteNonQuery has finished.
 			.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
