@@ -66,7 +66,7 @@ Public Class DesignWorkflowForm
         WorkflowVersionBindingSource.DataSource = Me.WorkflowVersion
         ' This message is shown from the constructor, before the form itself appears, every time a
         ' workflow is opened by id.
-        Client.Common.MyApplication.MsgBoxCustom(Label.GetLabel("@Workflow_WarningOldEditWorkflow"), "GartaNia", Label.GetLabel("@general_OK"), "", "", Me)
+        Client.Common.MyApplication.MsgBoxCustom(Label.GetLabel("@Workflow_WarningOldEditWorkflow"), "GartaNia", Label.GetLabel("@general_OK"), "", "", Me.Handle)
     End Sub
     Public Sub New(ByVal workflow As Fundamentals.Model.Workflow.Workflow, ByVal deleteIfCancel As Boolean)
         Me.New(deleteIfCancel)
@@ -690,6 +690,6 @@ Public Class DesignWorkflowForm
     ''' handlers go through the application's dialog with this form as owner.
     ''' </summary>
     Protected Function MsgBox(ByVal prompt As Object, Optional ByVal buttons As MsgBoxStyle = MsgBoxStyle.OkOnly, Optional ByVal title As Object = Nothing) As MsgBoxResult
-        Return Client.Common.MyApplication.MsgBox(prompt, buttons, title, Me, "")
+        Return Client.Common.MyApplication.MsgBox(prompt, buttons, CStr(title), Me, "")
     End Function
 End Class

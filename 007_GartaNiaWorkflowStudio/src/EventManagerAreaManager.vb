@@ -248,11 +248,11 @@ Public Class EventManagerAreaManager
     ' Only these six tables get entries, so indexing ObjectTypes by any other table id throws
     ' KeyNotFoundException. Contact and Company load the same contact types into separate lists.
     ObjectTypes = New Dictionary(Of TableId, ArrayList)
-    ObjectTypes(TableId.Document) = New ArrayList(DocumentType.LoadAllGeneral(My.MyApplication.Provider, DocumentTypeAccessibility.All))
-    ObjectTypes(TableId.Project) = New ArrayList(FileType.LoadAll(My.MyApplication.Provider))
+    ObjectTypes(TableId.Document) = New ArrayList(Model.DocumentType.LoadAllGeneral(My.MyApplication.Provider, DocumentTypeAccessibility.All))
+    ObjectTypes(TableId.Project) = New ArrayList(Model.FileType.LoadAll(My.MyApplication.Provider))
     ObjectTypes(TableId.Contact) = New ArrayList(ContactType.LoadAll(My.MyApplication.Provider))
     ObjectTypes(TableId.Company) = New ArrayList(ContactType.LoadAll(My.MyApplication.Provider))
-    ObjectTypes(TableId.Workflow) = New ArrayList(MetaForms.Form.LoadByType(My.MyApplication.Provider, Enums.Designer.FormType.Workflow, MetaForms.Form.SortType.Name))
+    ObjectTypes(TableId.Workflow) = New ArrayList(MetaForms.Form.LoadByType(My.MyApplication.Provider, Enums.Designer.FormType.Workflow, MetaForms.Form.SortType.ByName))
     ObjectTypes(TableId.Task) = New ArrayList(TaskType.LoadAll(My.MyApplication.Provider))
   End Sub
 
@@ -282,7 +282,7 @@ Public Class EventManagerAreaManager
   ''' </summary>
   Private Function GenerateWseConditionXml(objectTypeIds As Integer(), targetTableId As TableId) As String
     Dim builder = New StringBuilder()
-    builder.AppendLine(String.Format(WseConditionXmlHeader, SecurityElement.Escape(Convert.ToString(CInt(targetTableId)))))
+    builder.AppendLine(String.Format(WseConditionXmlHeader, SecurityElement.Escape(System.Convert.ToString(CInt(targetTableId)))))
 
     For Each objectTypeId As Integer In objectTypeIds
       Dim values As Object() = Nothing
@@ -307,7 +307,7 @@ Public Class EventManagerAreaManager
       For i As Integer = 0 To values.Length - 1
         ' Every value is escaped because the templates quote attributes with single quotes, and a
         ' raw quote, ampersand or angle bracket would break the XML.
-        strs(i) = SecurityElement.Escape(Convert.ToString(values(i)))
+        strs(i) = SecurityElement.Escape(System.Convert.ToString(values(i)))
       Next
 
       builder.AppendLine(String.Format(WseConditionXmlRow, strs))

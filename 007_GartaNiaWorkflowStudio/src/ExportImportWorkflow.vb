@@ -13,7 +13,7 @@ Public Class SystemEventsSelectionAttributes
 End Class
 
 Public Class WseContainer
-    Public ReadOnly Property Item As WorkflowSystemEvent
+    Public ReadOnly Property Item As Fundamentals.Model.Workflow.WorkflowSystemEvent
     Public Property IsEnabled As Boolean
     Public Property IsModified As Boolean
     Public Property IsLoadedFromStorage As Boolean
@@ -22,7 +22,7 @@ Public Class WseContainer
     ''' Events loaded from storage start enabled and new ones start disabled, because IsEnabled
     ''' copies isLoadedFromStorage.
     ''' </summary>
-    Public Sub New(wse As WorkflowSystemEvent, isLoadedFromStorage As Boolean)
+    Public Sub New(wse As Fundamentals.Model.Workflow.WorkflowSystemEvent, isLoadedFromStorage As Boolean)
         Item = wse
         Me.IsLoadedFromStorage = isLoadedFromStorage
         IsEnabled = isLoadedFromStorage
@@ -32,7 +32,7 @@ End Class
 Public Class ExportWorkflow
     Public Property ParentForm() As Form
     Private _Workflow As GartaNia.Fundamentals.Model.Workflow.Workflow
-    Private _CurrentWorkflowVersion As WorkflowVersion
+    Private _CurrentWorkflowVersion As Fundamentals.Model.Workflow.WorkflowVersion
     Sub New(parentForm As Form, workflow As GartaNia.Fundamentals.Model.Workflow.Workflow)
         Me.ParentForm = parentForm
         _Workflow = workflow
@@ -96,9 +96,9 @@ Public Class ExportWorkflow
     Private Sub LoadCurrentWorkflowVersion()
 
         ' Prefers the latest published version and falls back to the latest version of any state.
-        _CurrentWorkflowVersion = WorkflowVersion.LoadLatestPublishedVersion(My.MyApplication.Provider, _Workflow.WorkflowId)
+        _CurrentWorkflowVersion = Fundamentals.Model.Workflow.WorkflowVersion.LoadLatestPublishedVersion(My.MyApplication.Provider, _Workflow.WorkflowId)
         If _CurrentWorkflowVersion Is Nothing Then
-            _CurrentWorkflowVersion = WorkflowVersion.LoadLatestVersion(My.MyApplication.Provider, _Workflow.WorkflowId)
+            _CurrentWorkflowVersion = Fundamentals.Model.Workflow.WorkflowVersion.LoadLatestVersion(My.MyApplication.Provider, _Workflow.WorkflowId)
         End If
 
     End Sub
@@ -141,7 +141,7 @@ Public Class ImportWorkflow
     End Property
 
     Private _CurrentOldClassName As String
-    Private _CurrentWorkflowVersion As WorkflowVersion
+    Private _CurrentWorkflowVersion As Fundamentals.Model.Workflow.WorkflowVersion
     Private _CurrentWorkflow As GartaNia.Fundamentals.Model.Workflow.Workflow
 
     Sub New(parentForm As Form)
@@ -214,7 +214,7 @@ Public Class ImportWorkflow
         Dim workflowElement As Xml.XmlElement = CType(workflowDescription.GetElementsByTagName("Workflow")(0), Xml.XmlElement)
         Dim workflowVersionElement As Xml.XmlElement = CType(workflowDescription.GetElementsByTagName("WorkflowVersion")(0), Xml.XmlElement)
 
-        _CurrentWorkflowVersion = WorkflowVersion.FromXml(My.MyApplication.Provider, workflowVersionElement)
+        _CurrentWorkflowVersion = Fundamentals.Model.Workflow.WorkflowVersion.FromXml(My.MyApplication.Provider, workflowVersionElement)
         _CurrentWorkflow = GartaNia.Fundamentals.Model.Workflow.Workflow.FromXml(My.MyApplication.Provider, workflowElement)
         _CurrentWorkflowVersion.Workflow = _CurrentWorkflow
         ' Kept so the XOML text can be rewritten to the version's ClassName when the version is
@@ -255,9 +255,9 @@ Public Class ImportWorkflow
     Private Sub SaveCurrentWorkflowProperties(workflowDescription As Xml.XmlElement)
 
         ' Each property is attached to the new version with id 0, so it is saved as a new record.
-        Dim workflowVersionPropertyCollection As GartaNiaObjectList(Of WorkflowVersionProperty) = GartaNiaObjectList(Of WorkflowVersionProperty).FromXml(My.MyApplication.Provider.WorkflowVersionProperty, workflowDescription, "WorkflowProperties")
+        Dim workflowVersionPropertyCollection As GartaNiaObjectList(Of Fundamentals.Model.Workflow.WorkflowVersionProperty) = GartaNiaObjectList(Of Fundamentals.Model.Workflow.WorkflowVersionProperty).FromXml(My.MyApplication.Provider.WorkflowVersionProperty, workflowDescription, "WorkflowProperties")
         If workflowVersionPropertyCollection IsNot Nothing AndAlso workflowVersionPropertyCollection.Count > 0 Then
-            For Each workflowVersionProperty As WorkflowVersionProperty In workflowVersionPropertyCollection
+            For Each workflowVersionProperty As Fundamentals.Model.Workflow.WorkflowVersionProperty In workflowVersionPropertyCollection
                 workflowVersionProperty.WorkflowVersionId = _CurrentWorkflowVersion.WorkflowVersionId
                 workflowVersionProperty.WorkflowVersionPropertyId = 0
                 workflowVersionProperty.Save()

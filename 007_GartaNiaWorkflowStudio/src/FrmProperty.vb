@@ -76,8 +76,8 @@ Public Class FrmProperty
     Private Sub FillListInputFromEnum()
         PropertyTypeComboBox.Items.Clear()
         Dim propertyTypeItem As New ComboItem
-        propertyTypeItem.Text = EnumValueToLabel.EnumValueToString(WorkflowPropertyDataTypes.String)
-        propertyTypeItem.Tag = WorkflowPropertyDataTypes.String
+        propertyTypeItem.Text = EnumValueToLabel.EnumValueToString(WorkflowPropertyDataTypes.System_String)
+        propertyTypeItem.Tag = WorkflowPropertyDataTypes.System_String
         PropertyTypeComboBox.Items.Add(propertyTypeItem)
     End Sub
 

@@ -117,22 +117,22 @@ Public Class InstanceSearchResultItem
           If WorkflowInstanceNode.EventCount > 0 Then
             WorkflowSearchResultItem.PaintCell(dataGridViewX, e, foreColor, backColor, DisplayText, WorkflowInstanceNode.WorkflowDescription, My.Resources.flash_16x16)
           Else
-            WorkflowSearchResultItem.PaintCell(dataGridViewX, e, foreColor, backColor, DisplayText, WorkflowInstanceNode.WorkflowDescription, Nothing)
+            WorkflowSearchResultItem.PaintCell(dataGridViewX, e, foreColor, backColor, DisplayText, WorkflowInstanceNode.WorkflowDescription)
           End If
         Case "BasedOn".ToLower
           ' An empty Title means the base object was deleted, so its text is drawn in red.
           If String.IsNullOrEmpty(_WorkflowInstanceNode.Title) Then
             foreColor = Color.Red
           End If
-          WorkflowSearchResultItem.PaintCell(dataGridViewX, e, foreColor, backColor, BasedOn, BasedOnDescription, Nothing)
+          WorkflowSearchResultItem.PaintCell(dataGridViewX, e, foreColor, backColor, BasedOn, BasedOnDescription)
 
         Case "InitiatedTitle".ToLower
           ' For InitiatedBy -3 and -2, a fixed label is shown instead of a name. Every other value
           ' is drawn through PaintCell1 with the initiator's display name.
           If _WorkflowInstanceNode.InitiatedBy = -3 Then
-            WorkflowSearchResultItem.PaintCell(dataGridViewX, e, foreColor, backColor, _WorkflowInstanceNode.Initiated.ToLocalTime.ToString(), Label.GetLabel("@Workflow_ByActivity"), Nothing)
+            WorkflowSearchResultItem.PaintCell(dataGridViewX, e, foreColor, backColor, _WorkflowInstanceNode.Initiated.ToLocalTime.ToString(), Label.GetLabel("@Workflow_ByActivity"))
           ElseIf _WorkflowInstanceNode.InitiatedBy = -2 Then
-            WorkflowSearchResultItem.PaintCell(dataGridViewX, e, foreColor, backColor, _WorkflowInstanceNode.Initiated.ToLocalTime.ToString(), Label.GetLabel("@General_OnEvent"), Nothing)
+            WorkflowSearchResultItem.PaintCell(dataGridViewX, e, foreColor, backColor, _WorkflowInstanceNode.Initiated.ToLocalTime.ToString(), Label.GetLabel("@General_OnEvent"))
           Else
             WorkflowSearchResultItem.PaintCell1(dataGridViewX, e, foreColor, backColor, _WorkflowInstanceNode.Initiated.ToLocalTime.ToString(), Label.GetLabel("@Search_By") & " " & _WorkflowInstanceNode.InitiatedBy_DisplayName, Nothing)
           End If

@@ -18,7 +18,7 @@ Imports GartaNia.Fundamentals
 Public Class ManagementStudio
     Inherits Office2007RibbonForm
 
-    Private DefaultZoom As ComboItem
+    Private DefaultZoom As DevComponents.Editors.ComboItem
     ''' <summary>
     ''' Stays False until the form has first been shown. The Resize handler uses it to skip size
     ''' changes made while loading.
@@ -511,8 +511,8 @@ Public Class ManagementStudio
         StyleManager.ChangeStyle(eStyle.Office2010Black)
 
         ' Set Theme Colors and the Style color selection
-        If Not ApplicationUserPreferences.IsColorEmpty Then
-            StyleManager.ColorTint = ApplicationUserPreferences.StyleColor
+        If Not My.MyApplication.ApplicationUserPreferences.IsColorEmpty Then
+            StyleManager.ColorTint = My.MyApplication.ApplicationUserPreferences.StyleColor
         End If
         ApplyGridBackgroundColor(Nothing, Nothing)
 
@@ -623,8 +623,8 @@ Public Class ManagementStudio
         ' closed.
         For Each openForm As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) Not f Is Me)
             If Application.OpenForms.Cast(Of Form)().Contains(openForm) Then
-                If TypeOf openForm Is UserInterface.General.ISilentClosable Then
-                    DirectCast(openForm, UserInterface.General.ISilentClosable).SilentClose = True
+                If TypeOf openForm Is Client.UserInterface.General.ISilentClosable Then
+                    DirectCast(openForm, Client.UserInterface.General.ISilentClosable).SilentClose = True
                 End If
                 openForm.Close()
             End If

@@ -207,18 +207,18 @@ Public Class StudioAreaManager
                         'In future they worth to be handled.
 
                     Case Enums.Designer.BaseFieldType.CHECKBOX
-                        myLst.Add(New GartaNiaField(dr.Name, GetType(Boolean).ToString, True))
+                        myLst.Add(New GartaNiaField(dr.Name, GetType(Boolean).ToString, True, False))
                     Case Enums.Designer.BaseFieldType.DATETIME,
                          Enums.Designer.BaseFieldType.DATE
-                        myLst.Add(New GartaNiaField(dr.Name, GetType(DateTime).ToString, True))
+                        myLst.Add(New GartaNiaField(dr.Name, GetType(DateTime).ToString, True, False))
                     Case Enums.Designer.BaseFieldType.DECIMALNUMBER
-                        myLst.Add(New GartaNiaField(dr.Name, GetType(Double).ToString, True))
+                        myLst.Add(New GartaNiaField(dr.Name, GetType(Double).ToString, True, False))
                     Case Enums.Designer.BaseFieldType.DROPDOWN,
                          Enums.Designer.BaseFieldType.LIST
-                        myLst.Add(New GartaNiaField(dr.Name, GetType(String).ToString, True))
+                        myLst.Add(New GartaNiaField(dr.Name, GetType(String).ToString, True, False))
                     Case Enums.Designer.BaseFieldType.INTEGER,
                          Enums.Designer.BaseFieldType.RADIOBUTTON
-                        myLst.Add(New GartaNiaField(dr.Name, GetType(Integer).ToString, True))
+                        myLst.Add(New GartaNiaField(dr.Name, GetType(Integer).ToString, True, False))
                 End Select
             End If
         Next
@@ -282,15 +282,15 @@ Public Class StudioAreaManager
                     'In future they worth to be handled
 
                     Case Enums.Designer.BaseFieldType.CHECKBOX
-                        myLst.Add(New GartaNiaField(prefix & dr.Name, GetType(Boolean).ToString, True))
+                        myLst.Add(New GartaNiaField(prefix & dr.Name, GetType(Boolean).ToString, True, False))
                     Case Enums.Designer.BaseFieldType.INTEGER,
                          Enums.Designer.BaseFieldType.RADIOBUTTON
-                        myLst.Add(New GartaNiaField(prefix & dr.Name, GetType(Integer).ToString, True))
+                        myLst.Add(New GartaNiaField(prefix & dr.Name, GetType(Integer).ToString, True, False))
                     Case Enums.Designer.BaseFieldType.DECIMALNUMBER
-                        myLst.Add(New GartaNiaField(prefix & dr.Name, GetType(Double).ToString, True))
+                        myLst.Add(New GartaNiaField(prefix & dr.Name, GetType(Double).ToString, True, False))
                     Case Enums.Designer.BaseFieldType.DATE,
                          Enums.Designer.BaseFieldType.DATETIME
-                        myLst.Add(New GartaNiaField(prefix & dr.Name, GetType(DateTime).ToString, True))
+                        myLst.Add(New GartaNiaField(prefix & dr.Name, GetType(DateTime).ToString, True, False))
                 End Select
             End If
         Next
@@ -437,18 +437,18 @@ Public Class StudioAreaManager
 
             Select Case SelectedWorkflow.TableId
                 Case TableId.DOCUMENT
-                    Dim allDocumentTypes As GartaNiaObjectList(Of DocumentType) = DocumentType.LoadAllGeneral(My.MyApplication.Provider)
+                    Dim allDocumentTypes As GartaNiaObjectList(Of Model.DocumentType) = Model.DocumentType.LoadAllGeneral(My.MyApplication.Provider)
                     ' The prompt is preselected with the types already related to this
                     ' workflow.
-                    Dim documentTypes As DocumentType() = MultipleItemsSelectionDialog(Of DocumentType).Prompt(allDocumentTypes, allDocumentTypes.Where(Function(o) relatedTypes.Contains(o.DocumentTypeId)).ToArray, "Name", Fundamentals.Label.GetLabel("@General_SelectItems", My.MyApplication.Provider))
+                    Dim documentTypes As Model.DocumentType() = MultipleItemsSelectionDialog(Of Model.DocumentType).Prompt(allDocumentTypes, allDocumentTypes.Where(Function(o) relatedTypes.Contains(o.DocumentTypeId)).ToArray, "Name", Fundamentals.Label.GetLabel("@General_SelectItems", My.MyApplication.Provider))
                     If documentTypes IsNot Nothing Then
                         values = documentTypes.Select(Function(dt) dt.DocumentTypeId).ToArray()
                     End If
 
 
                 Case TableId.File
-                    Dim allFileTypes As GartaNiaObjectList(Of FileType) = FileType.LoadAll(My.MyApplication.Provider)
-                    Dim fileTypes As FileType() = MultipleItemsSelectionDialog(Of FileType).Prompt(allFileTypes, allFileTypes.Where(Function(o) relatedTypes.Contains(o.FileTypeId)).ToArray, "Name", Fundamentals.Label.GetLabel("@General_SelectItems", My.MyApplication.Provider))
+                    Dim allFileTypes As GartaNiaObjectList(Of Model.FileType) = Model.FileType.LoadAll(My.MyApplication.Provider)
+                    Dim fileTypes As Model.FileType() = MultipleItemsSelectionDialog(Of Model.FileType).Prompt(allFileTypes, allFileTypes.Where(Function(o) relatedTypes.Contains(o.FileTypeId)).ToArray, "Name", Fundamentals.Label.GetLabel("@General_SelectItems", My.MyApplication.Provider))
                     If fileTypes IsNot Nothing Then
                         values = fileTypes.Select(Function(ft) ft.FileTypeId).ToArray()
                     End If
@@ -471,7 +471,7 @@ Public Class StudioAreaManager
 
                 Case TableId.Form
                     ' Only report forms are offered, sorted by id.
-                    Dim allFormTypes As GartaNiaObjectList(Of Model.MetaForms.Form) = Model.MetaForms.Form.LoadByType(My.MyApplication.Provider, Enums.Designer.FormType.ReportForm, Model.MetaForms.Form.SortType.Id)
+                    Dim allFormTypes As GartaNiaObjectList(Of Model.MetaForms.Form) = Model.MetaForms.Form.LoadByType(My.MyApplication.Provider, Enums.Designer.FormType.ReportForm, Model.MetaForms.Form.SortType.ById)
                     Dim formTypes As Model.MetaForms.Form() = MultipleItemsSelectionDialog(Of Model.MetaForms.Form).Prompt(allFormTypes, allFormTypes.Where(Function(o) relatedTypes.Contains(o.FormId)).ToArray, "Name", Fundamentals.Label.GetLabel("@General_SelectItems", My.MyApplication.Provider))
                     If formTypes IsNot Nothing Then
                         values = formTypes.Select(Function(f) f.FormId).ToArray()

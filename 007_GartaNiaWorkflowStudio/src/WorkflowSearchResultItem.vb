@@ -162,26 +162,26 @@ Public Class WorkflowSearchResultItem
 
             Select Case col.ToLower()
                 Case "Name".ToLower()
-                    PaintCell(dataGridViewX, e, fcolor, bcolor, Name, FormDescription, Nothing)
+                    PaintCell(dataGridViewX, e, fcolor, bcolor, Name, FormDescription)
                 Case "Permissions".ToLower()
                     PaintCell(dataGridViewX, e, fcolor, bcolor, Permissions)
                 Case "Created".ToLower()
                     ' Anything within one day of Date.MinValue is treated as unset. This lets a
                     ' minimum date shifted by a time-zone offset still paint as an empty cell.
                     If _Workflow.Created_LocalTime > Date.MinValue.AddDays(1) Then
-                        PaintCell(dataGridViewX, e, fcolor, bcolor, _Workflow.Created_LocalTime.ToString, _Workflow.CreatedBy_DisplayName, Nothing)
+                        PaintCell(dataGridViewX, e, fcolor, bcolor, _Workflow.Created_LocalTime.ToString, _Workflow.CreatedBy_DisplayName)
                     Else
                         PaintCell(dataGridViewX, e, fcolor, bcolor, "")
                     End If
                 Case "LastEdited".ToLower()
                     If _Workflow.LastEdited_LocalTime > Date.MinValue.AddDays(1) Then
-                        PaintCell(dataGridViewX, e, fcolor, bcolor, _Workflow.LastEdited_LocalTime.ToString, _Workflow.LastEditedBy_DisplayName, Nothing)
+                        PaintCell(dataGridViewX, e, fcolor, bcolor, _Workflow.LastEdited_LocalTime.ToString, _Workflow.LastEditedBy_DisplayName)
                     Else
                         PaintCell(dataGridViewX, e, fcolor, bcolor, "")
                     End If
                 Case "Published".ToLower()
                     If _Workflow.Published_LocalTime > Date.MinValue.AddDays(1) Then
-                        PaintCell(dataGridViewX, e, fcolor, bcolor, _Workflow.Published_LocalTime.ToString, _Workflow.PublishedBy_DisplayName, Nothing)
+                        PaintCell(dataGridViewX, e, fcolor, bcolor, _Workflow.Published_LocalTime.ToString, _Workflow.PublishedBy_DisplayName)
                     Else
                         PaintCell(dataGridViewX, e, fcolor, bcolor, "")
                     End If

@@ -19,6 +19,11 @@ Namespace DevComponents.Editors
             Me.Text = text
         End Sub
 
+        Public Sub New(text As String, image As Image)
+            Me.Text = text
+            Me.Image = image
+        End Sub
+
         Friend Sub RaiseClick()
             RaiseEvent Click(Me, EventArgs.Empty)
         End Sub

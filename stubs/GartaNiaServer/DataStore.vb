@@ -49,6 +49,13 @@ Public Class DataStore
         Return result
     End Function
 
+    ''' <summary>
+    ''' An attribute of the &lt;general&gt; element (the server's general data, e.g. its version).
+    ''' </summary>
+    Public Function General(ByVal name As String) As String
+        Return If(CStr(Section("general").Attribute(name)), String.Empty)
+    End Function
+
 #Region " Users "
 
     ''' <summary>

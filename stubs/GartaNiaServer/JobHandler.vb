@@ -138,6 +138,15 @@ Public Class JobHandler
             Case "LoadAllView"
                 Return ListAnswer(_Data.Records("View"))
 
+            ' ---- the server's general data: its version, and the session's admin mode ----
+            Case "Invariant_Check_ServerVersion"
+                Return _Data.General("version")
+            Case "Invariant_Check_ServerFileVersion"
+                Return _Data.General("versionFile")
+            Case "WebServiceProviderGeneral_ResetAdminMode"
+                ' The stand-in grants no administrator mode, so no session holds one to reset.
+                Return String.Empty
+
             ' ---- the licence: read again from the data file ----
             Case "ReloadLicense"
                 _Data.Reload()

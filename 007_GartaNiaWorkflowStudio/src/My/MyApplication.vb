@@ -51,7 +51,7 @@ Namespace My
     ' NetworkAvailabilityChanged: Raised when the network connection is connected or disconnected.
     Partial Friend Class MyApplication
 
-        Private _Session As WebServiceSession
+        Private _Session As GartaNia.Fundamentals.Model.Session.WebServiceSession
         Private _GartaniaConfigPath As String = String.Empty
 
         Private Shared WithEvents _Provider As Providers.WebService.Provider
@@ -95,7 +95,7 @@ Namespace My
                         End If
                     Next
                 Catch ex As Exception
-                    LogException.LogFromOutlook(_Provider, ex.ToString, False)
+                    GartaNia.Fundamentals.Model.Log.LogException.LogFromOutlook(_Provider, ex.ToString, False)
                     MsgBox(ex.ToString, MsgBoxStyle.Critical, "GartaNia")
                 End Try
             End If
@@ -116,7 +116,7 @@ Namespace My
                     End If
                 Next
             Catch ex As Exception
-                LogException.Log(_Provider, ex.ToString, ExceptionType.WorkflowStudio, True)
+                GartaNia.Fundamentals.Model.Log.LogException.Log(_Provider, ex.ToString, ExceptionType.WFStudio, True)
             End Try
             Return serverUri
         End Function
@@ -226,7 +226,7 @@ Namespace My
             LoadLabels()
             CheckIcons()
 
-            If Not GeneralPermission.HasPermission([Function].ManageWorkflow) Then
+            If Not GeneralPermission.HasPermission(GartaNia.Fundamentals.Enums.Function.General_ManageWorkFlow) Then
                 MessageBox.Show(GartaNia.Fundamentals.Label.GetLabel("@General_NoPermissionsToWorkWithWorkflow", Provider),
                                                 GartaNia.Fundamentals.Label.GetLabel("@Workflow_GartaniaWorkflowStudio", Provider),
                                                 MessageBoxButtons.OK)
@@ -251,18 +251,18 @@ Namespace My
             End Get
         End Property
 
-        Private WithEvents _OfflineProvider As Offline.Provider
-        Public Property OfflineProvider As Offline.Provider
+        Private WithEvents _OfflineProvider As Providers.Offline.Provider
+        Public Property OfflineProvider As Providers.Offline.Provider
             Get
                 If _OfflineProvider Is Nothing Then
-                    _OfflineProvider = Offline.Provider.Create(New IO.DirectoryInfo(OfflinePath), New IO.DirectoryInfo(CachePath))
+                    _OfflineProvider = Providers.Offline.Provider.Create(New IO.DirectoryInfo(OfflinePath), New IO.DirectoryInfo(CachePath))
                     GartaNia.Fundamentals.Model.Provider.SharedOfflineProvider = _OfflineProvider
 
                 End If
 
                 Return _OfflineProvider
             End Get
-            Set(value As Offline.Provider)
+            Set(value As Providers.Offline.Provider)
                 _OfflineProvider = value
                 GartaNia.Fundamentals.Model.Provider.SharedOfflineProvider = _OfflineProvider
             End Set
@@ -303,7 +303,7 @@ Namespace My
                     Return False
                 End If
 
-                Dim user As Users.User = LoadCurrentUser(Providers.WebService.Provider.Create(WebServiceSession.Create, Nothing, "", ""))
+                Dim user As GartaNia.Fundamentals.Model.Users.User = LoadCurrentUser(Providers.WebService.Provider.Create(GartaNia.Fundamentals.Model.Session.WebServiceSession.Create, Nothing, "", ""))
 
                 If (user IsNot Nothing) Then
                     Global.GartaNia.Workflow.Studio.My.Application.RecreateProvidersForUser(user, "", "")
@@ -317,8 +317,8 @@ Namespace My
 
         Private Sub UpdateGartaNia_CloudVersion()
 
-            Dim currentServerVersion As Version = ServerVersion 'version of web service
-            Dim clientVersion As Version = New Version(FileVersionInfo.GetVersionInfo(System.Windows.Forms.Application.ExecutablePath).FileVersion)
+            Dim currentServerVersion As System.Version = ServerVersion 'version of web service
+            Dim clientVersion As System.Version = New System.Version(FileVersionInfo.GetVersionInfo(System.Windows.Forms.Application.ExecutablePath).FileVersion)
 
             If Not (currentServerVersion.Major = clientVersion.Major AndAlso
                     currentServerVersion.Minor = clientVersion.Minor) Then
@@ -369,7 +369,7 @@ Namespace My
                 bindings.Security.Transport.ClientCredentialType = CType([Enum].Parse(GetType(HttpClientCredentialType), GetAttribValue("clientCredentialType", nodeBindings, HttpClientCredentialType.Windows)), HttpClientCredentialType)
 
             Catch ex As Exception
-                LogException.Log(_Provider, ex.ToString, ExceptionType.WorkflowStudio, True)
+                GartaNia.Fundamentals.Model.Log.LogException.Log(_Provider, ex.ToString, ExceptionType.WFStudio, True)
             End Try
             Return bindings
         End Function
@@ -392,7 +392,7 @@ Namespace My
 
 
             Catch ex As Exception
-                LogException.Log(_Provider, ex.ToString, ExceptionType.WorkflowStudio, True)
+                GartaNia.Fundamentals.Model.Log.LogException.Log(_Provider, ex.ToString, ExceptionType.WFStudio, True)
             End Try
         End Function
 
@@ -405,11 +405,11 @@ Namespace My
         End Function
 
 
-        Public Sub RecreateProvidersForUser(user As Users.User, userName As String, password As String)
+        Public Sub RecreateProvidersForUser(user As GartaNia.Fundamentals.Model.Users.User, userName As String, password As String)
             FixLoggedUser(user, userName, password)
             Dim credential = New NetworkCredential(userName, password)
 
-            _Session = WebServiceSession.Create
+            _Session = GartaNia.Fundamentals.Model.Session.WebServiceSession.Create
 
             GartaNia.ApplicationContext.CreateWebServerApplicationContext(String.Empty, GartaNia.Client.Common.MyApplication.GetCurrentCustomWebServer())
             Provider = Providers.WebService.Provider.Create(_Session, user, userName, password)
@@ -443,7 +443,7 @@ Namespace My
 
             GartaNia.Client.SplashScreen.SplashScreen_UpdateStatusText("Initializing connection...")
 
-            _Session = WebServiceSession.Create
+            _Session = GartaNia.Fundamentals.Model.Session.WebServiceSession.Create
 
             GartaNia.ApplicationContext.CreateWebServerApplicationContext([Shared].GartaNiaWebServerUrl, String.Empty)
 
@@ -597,20 +597,20 @@ Namespace My
                 Dim FirstlanguageID = CInt(GartaNia.Fundamentals.Model.Users.User.GetLanguageFromSettings(Provider))
                 If FirstlanguageID < 1 Then
                     FirstlanguageID = CInt(LicenseLic.GetDefaultOrFirstLanguage)
-                    GartaNia.Fundamentals.Model.Users.User.UpdateUserLanguage(Provider, Provider.UserId, FirstlanguageID, True, UserSaveSourceCaller.WorkflowStudio)
+                    GartaNia.Fundamentals.Model.Users.User.UpdateUserLanguage(Provider, Provider.UserId, FirstlanguageID, True, UserSaveSourceCaller.WorkfrlowStudio)
                 End If
             End If
 
         End Sub
 
-        Private Shared _ServerVersion As Version
+        Private Shared _ServerVersion As System.Version
 
-        Public Shared ReadOnly Property ServerVersion As Version
+        Public Shared ReadOnly Property ServerVersion As System.Version
             Get
 
                 If _ServerVersion Is Nothing Then
                     Dim versionStr As String = Check_ServerVersion(Provider)
-                    _ServerVersion = New Version(versionStr)
+                    _ServerVersion = New System.Version(versionStr)
                 End If
 
                 Return _ServerVersion
@@ -672,8 +672,8 @@ Namespace My
 
         Private Sub UpdateGartaNia()
 
-            Dim currentServerVersion As Version = ServerVersion
-            Dim clientVersion As New Version(FileVersionInfo.GetVersionInfo(System.Windows.Forms.Application.ExecutablePath).FileVersion)
+            Dim currentServerVersion As System.Version = ServerVersion
+            Dim clientVersion As New System.Version(FileVersionInfo.GetVersionInfo(System.Windows.Forms.Application.ExecutablePath).FileVersion)
 
             If Not (currentServerVersion.Major = clientVersion.Major AndAlso
                     currentServerVersion.Minor = clientVersion.Minor) Then
@@ -794,8 +794,8 @@ Namespace My
                         Dim clientFileVersion = FileVersionInfo.GetVersionInfo(System.Windows.Forms.Application.ExecutablePath)
                         Dim serverFileVersion = FileVersionInfo.GetVersionInfo(fi.FullName)
 
-                        Dim clientVersionNumber As New Version(serverFileVersion.FileVersion)
-                        Dim serverVersionNumber As New Version(clientFileVersion.FileVersion)
+                        Dim clientVersionNumber As New System.Version(serverFileVersion.FileVersion)
+                        Dim serverVersionNumber As New System.Version(clientFileVersion.FileVersion)
 
                         If Not (clientVersionNumber.Major = serverVersionNumber.Major AndAlso
                                  clientVersionNumber.Minor = serverVersionNumber.Minor AndAlso
@@ -892,7 +892,7 @@ Namespace My
 
             Dim exceptionForm = New ExceptionMessage(description, exceptionText)
 
-            If GeneralPermission.HasPermission([Function].ViewActiveUsersList) Then
+            If GeneralPermission.HasPermission(GartaNia.Fundamentals.Enums.Function.General_ViewActiveUsers) Then
 
                 Dim button As DevComponents.DotNetBar.ButtonX = exceptionForm.AddButton(GartaNia.Fundamentals.Label.GetLabel("@General_ViewActiveUsersList", Provider))
                 AddHandler button.Click, AddressOf ShowActiveUsersButton_Click
@@ -1167,10 +1167,10 @@ Namespace My
 
         Private Sub CheckCache()
 
-            Dim localIcons As GartaNiaDictionary(Of NodeType, ModificationLog) = ModificationLog.LoadAll(OfflineProvider)
+            Dim localIcons As GartaNiaDictionary(Of NodeType, GartaNia.Fundamentals.Model.Log.ModificationLog) = GartaNia.Fundamentals.Model.Log.ModificationLog.LoadAll(OfflineProvider)
 
             If (localIcons IsNot Nothing AndAlso localIcons.Count <> 0) Then
-                Dim serverIcons As GartaNiaDictionary(Of NodeType, ModificationLog) = ModificationLog.LoadAll(Provider)
+                Dim serverIcons As GartaNiaDictionary(Of NodeType, GartaNia.Fundamentals.Model.Log.ModificationLog) = GartaNia.Fundamentals.Model.Log.ModificationLog.LoadAll(Provider)
                 If (serverIcons IsNot Nothing AndAlso serverIcons.Count <> 0) Then
                     For Each iconKey As NodeType In localIcons.Keys
 
@@ -1203,7 +1203,7 @@ Namespace My
                     IO.Directory.CreateDirectory(directoryPath)
                     Return IO.Directory.Exists(directoryPath)
                 Catch ex As Exception
-                    LogException.LogFromClient(Provider, ex, False)
+                    GartaNia.Fundamentals.Model.Log.LogException.LogFromClient(Provider, ex, False)
                     Return False
                 End Try
             Else

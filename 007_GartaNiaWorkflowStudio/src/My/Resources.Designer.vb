@@ -200,9 +200,10 @@ Namespace My.Resources
             End Get
         End Property
 
-        Friend ReadOnly Property FW_logo__1_() As Global.System.Drawing.Bitmap
+        ''' <summary>The studio's logo icon (a blank placeholder).</summary>
+        Friend ReadOnly Property FW_logo__1_() As Global.System.Drawing.Icon
             Get
-                Return Picture("FW_logo__1_", 16, 16)
+                Return Global.System.Drawing.Icon.FromHandle(Picture("FW_logo__1_", 32, 32).GetHicon())
             End Get
         End Property
 

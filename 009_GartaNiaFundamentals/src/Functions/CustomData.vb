@@ -286,7 +286,7 @@ Public Class CustomData
                                                 ' January 1900 at noon, shown as a short date only.
                                                 ' Any value containing "-" is blanked instead.
                                                 If Not metaFormNode.InnerText.Contains("-") Then
-                                                    stringWithTags = stringWithTags.Replace(fullfield, DateTime.FromOADate(metaFormNode.InnerText).ToShortDateString)
+                                                    stringWithTags = stringWithTags.Replace(fullfield, System.DateTime.FromOADate(metaFormNode.InnerText).ToShortDateString)
                                                 Else
                                                     stringWithTags = stringWithTags.Replace(fullfield, "")
                                                 End If

@@ -79,5 +79,13 @@ Namespace Model
             Return DocumentContent.GetContent(provider, documentId, versionId, destinationPath, showProgress, hideProgress, mergeDocument, keepReadOnly)
         End Function
 
+
+        ''' <summary>True when the date the content was taken is known (DateTaken holds a date).</summary>
+        Public ReadOnly Property IsDateTakenDateFilled As Boolean
+            Get
+                Return DateTaken.HasValue AndAlso DateTaken.Value > GartaNia.Fundamentals.General.MIN_DATE
+            End Get
+        End Property
+
     End Class
 End Namespace

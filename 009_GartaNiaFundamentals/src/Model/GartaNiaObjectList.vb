@@ -43,6 +43,16 @@ Namespace Model
             Return currentElement
         End Function
 
+        ''' <summary>The list written as the child element name of parentElement, as ToXml(parentElement, name).</summary>
+        Public Function ToXmlElement(ByVal parentElement As System.Xml.XmlElement, ByVal name As String) As System.Xml.XmlElement
+            Return ToXml(parentElement, name)
+        End Function
+
+        ''' <summary>The list written as the child element name of parentElement with each item's own XML, as ToXml(parentElement, name).</summary>
+        Public Function ToXml_Basic(ByVal parentElement As System.Xml.XmlElement, ByVal name As String) As System.Xml.XmlElement
+            Return ToXml(parentElement, name)
+        End Function
+
         Public Overridable Function ToXml(ByVal parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
             Return ToXml(parentElement, DEFAULT_ELEMENT_NAME)
         End Function
@@ -146,6 +156,11 @@ Namespace Model
         ''' Reads the child element called name of parentElement, as written by ToXml(parent, name).
         ''' Without such a child the result is Nothing, so the caller's list stays unloaded.
         ''' </summary>
+        ''' <summary>The list ToXml_Basic wrote, read as FromXml(providerBase, parentElement, name) reads it.</summary>
+        Public Shared Function FromXml_Basic(ByVal providerBase As Providers.ProviderBase(Of T), ByVal parentElement As System.Xml.XmlElement, ByVal name As String) As GartaNiaObjectList(Of T)
+            Return FromXml(providerBase, parentElement, name)
+        End Function
+
         Public Shared Function FromXml(ByVal providerBase As Providers.ProviderBase(Of T), ByVal parentElement As System.Xml.XmlElement, ByVal name As String) As GartaNiaObjectList(Of T)
             Dim element As System.Xml.XmlElement = FindChild(parentElement, name)
             If element Is Nothing Then Return Nothing

@@ -21,6 +21,11 @@ Namespace Model
             MyBase.New(provider)
         End Sub
 
+        Public Sub New(ByVal provider As Provider, ByVal type As NumberSeriesType)
+            MyBase.New(provider)
+            Me.Type = type
+        End Sub
+
         Public Property NumberSeriesId As Integer
         Public Property DisplayName As String
         Public Property Equation As String

@@ -21,6 +21,28 @@ Namespace Model
         Public Property Type As NodeType
         Public Property ParentType As NodeType
 
+        ''' <summary>The lengths a path element's name may be cut to (the number is the length).</summary>
+        Public Enum StringLengthTypes
+            Name_50 = 50
+        End Enum
+
+        ''' <summary>True for the element of the general archive, the root the document paths start from.</summary>
+        Public ReadOnly Property IsGeneralArchive As Boolean
+            Get
+                Return Type = NodeType.GeneralArchive
+            End Get
+        End Property
+
+        ''' <summary>The path from the root to the record id of nodeType.</summary>
+        Public Shared Function GetPath(ByVal provider As Provider, ByVal id As Integer, ByVal nodeType As NodeType) As GartaNiaObjectList(Of PathElement)
+            Return provider.PathElement.GetPath(nodeType, id)
+        End Function
+
+        ''' <summary>The path to id of nodeType in the tree of treeType.</summary>
+        Public Shared Function GetTreePath(ByVal provider As Provider, ByVal id As Integer, ByVal nodeType As NodeType, ByVal treeType As TreeType) As GartaNiaObjectList(Of PathElement)
+            Return provider.PathElement.GetTreePath(id, nodeType, treeType)
+        End Function
+
         Public Shared Function Create(ByVal provider As Provider) As PathElement
             If provider Is Nothing Then Throw New ArgumentNullException("provider")
             Return New PathElement(provider)
@@ -63,7 +85,7 @@ Namespace Model
         ''' formatFileNames formats the names of organisation nodes as file names where the storage
         ''' supports it; withoutLastElement leaves out the node itself.
         ''' </summary>
-        Public Shared Function GetPathString(ByVal provider As Provider, ByVal id As Integer, ByVal nodeType As NodeType, ByVal formatFileNames As Boolean, ByVal withoutLastElement As Boolean) As String
+        Public Shared Function GetPathString(ByVal provider As Provider, ByVal id As Integer, ByVal nodeType As NodeType, Optional ByVal formatFileNames As Boolean = False, Optional ByVal withoutLastElement As Boolean = False) As String
             If provider Is Nothing Then Throw New ArgumentNullException("provider")
             Dim list As GartaNiaObjectList(Of PathElement)
             Dim databasePathElement As Providers.Database.PathElement = TryCast(provider.PathElement, Providers.Database.PathElement)

@@ -63,11 +63,11 @@ Public Class LocateServer
         Else
 
             Me.Text = "GartaNia Workflow Studio cannot reach the server"
-            ErrorLabel.Text = "GartaNia Workflow Studio cannot reach your company's GartaNia server due to network problems. Typical causes: " & Constants.vbCrLf _
-                             & "•" & vbTab & "You're not connected to WiFi or network cable anymore " & Constants.vbCrLf _
-                             & "•" & vbTab & "You've lost the VPN connection to your company " & Constants.vbCrLf _
-                             & "•" & vbTab & "Internet provider problems " & Constants.vbCrLf _
-                             & "•" & vbTab & "Other network related connection problems   " & Constants.vbCrLf _
+            ErrorLabel.Text = "GartaNia Workflow Studio cannot reach your company's GartaNia server due to network problems. Typical causes: " & vbCrLf _
+                             & "•" & vbTab & "You're not connected to WiFi or network cable anymore " & vbCrLf _
+                             & "•" & vbTab & "You've lost the VPN connection to your company " & vbCrLf _
+                             & "•" & vbTab & "Internet provider problems " & vbCrLf _
+                             & "•" & vbTab & "Other network related connection problems   " & vbCrLf _
                              & "Correct the problem and 'Retry'. Contact your company's IT or network administrator if the problem persists"
             DetailsButton.Text = "Details >>"
             RetryButton.Text = "Retry"

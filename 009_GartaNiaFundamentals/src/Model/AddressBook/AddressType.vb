@@ -41,6 +41,16 @@ Namespace Model.AddressBook
         Public Property Locked As Boolean
         Public Property OutlookType As OutlookAddressType
 
+        ''' <summary>
+        ''' The Outlook type whose name is name (any case, as a merge field's alias gives it); the
+        ''' type numbered 0 when no type has that name.
+        ''' </summary>
+        Public Shared Function GetOutlookAddressTypeByName(ByVal name As String) As OutlookAddressType
+            Dim result As OutlookAddressType
+            If Not String.IsNullOrEmpty(name) AndAlso System.Enum.TryParse(name.Trim(), True, result) AndAlso System.Enum.IsDefined(GetType(OutlookAddressType), result) Then Return result
+            Return CType(0, OutlookAddressType)
+        End Function
+
         Public Shared Function Create(ByVal provider As Provider) As AddressType
             If provider Is Nothing Then Throw New ArgumentNullException("provider")
             Return New AddressType(provider)

@@ -40,6 +40,16 @@ Namespace Model.AddressBook
         Public Property Locked As Boolean
         Public Property OutlookType As OutlookEmailAddressType
 
+        ''' <summary>
+        ''' The Outlook type whose name is name (any case, as a merge field's alias gives it); the
+        ''' type numbered 0 when no type has that name.
+        ''' </summary>
+        Public Shared Function GetOutlookEmailAddressTypeByName(ByVal name As String) As OutlookEmailAddressType
+            Dim result As OutlookEmailAddressType
+            If Not String.IsNullOrEmpty(name) AndAlso System.Enum.TryParse(name.Trim(), True, result) AndAlso System.Enum.IsDefined(GetType(OutlookEmailAddressType), result) Then Return result
+            Return CType(0, OutlookEmailAddressType)
+        End Function
+
         Public Shared Function Create(ByVal provider As Provider) As EmailAddressType
             If provider Is Nothing Then Throw New ArgumentNullException("provider")
             Return New EmailAddressType(provider)

@@ -44,6 +44,16 @@ Namespace Model.AddressBook
         Public Property ShowOnUser As Boolean
         Public Property Locked As Boolean
 
+        ''' <summary>
+        ''' The Outlook type whose name is name (any case, as a merge field's alias gives it); the
+        ''' type numbered 0 when no type has that name.
+        ''' </summary>
+        Public Shared Function GetOutlookPhoneTypeByName(ByVal name As String) As OutlookPhoneType
+            Dim result As OutlookPhoneType
+            If Not String.IsNullOrEmpty(name) AndAlso System.Enum.TryParse(name.Trim(), True, result) AndAlso System.Enum.IsDefined(GetType(OutlookPhoneType), result) Then Return result
+            Return CType(0, OutlookPhoneType)
+        End Function
+
         Public Shared Function Create(ByVal provider As Provider) As PhoneType
             If provider Is Nothing Then Throw New ArgumentNullException("provider")
             Return New PhoneType(provider)

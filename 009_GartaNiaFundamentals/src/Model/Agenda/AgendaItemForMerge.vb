@@ -327,11 +327,11 @@ Namespace Model.Agenda
             If Not String.IsNullOrEmpty(DocumentFullPath) Then
                 ' Paths are encoded rather than stripped, so every character survives. FromXml
                 ' decodes them with Note.XMLDecode, and the two calls must stay paired.
-                SetAttribute(currentElement, "documentFullPath", GartaNia.Fundamentals.Model.Providers.Database.NodeBase.Note.XMLEncode(DocumentFullPath))
+                SetAttribute(currentElement, "documentFullPath", GartaNia.Fundamentals.Model.Providers.Database.Note.XMLEncode(DocumentFullPath))
             End If
 
             If Not String.IsNullOrEmpty(DecisionFullPath) Then
-                SetAttribute(currentElement, "decisionFullPath", GartaNia.Fundamentals.Model.Providers.Database.NodeBase.Note.XMLEncode(DecisionFullPath))
+                SetAttribute(currentElement, "decisionFullPath", GartaNia.Fundamentals.Model.Providers.Database.Note.XMLEncode(DecisionFullPath))
             End If
 
             SetAttribute(currentElement, "documentNumber", DocumentNumber)
@@ -406,13 +406,13 @@ Namespace Model.Agenda
                     .DocumentFullPath = GetString(currentElement, "documentFullPath")
 
                     ' Decode XML
-                    .DocumentFullPath = GartaNia.Fundamentals.Model.Providers.Database.NodeBase.Note.XMLDecode(.DocumentFullPath)
+                    .DocumentFullPath = GartaNia.Fundamentals.Model.Providers.Database.Note.XMLDecode(.DocumentFullPath)
                 End If
 
                 If (currentElement.Attributes("decisionFullPath") IsNot Nothing) Then
                     .DecisionFullPath = GetString(currentElement, "decisionFullPath")
 
-                    .DecisionFullPath = GartaNia.Fundamentals.Model.Providers.Database.NodeBase.Note.XMLDecode(.DecisionFullPath)
+                    .DecisionFullPath = GartaNia.Fundamentals.Model.Providers.Database.Note.XMLDecode(.DecisionFullPath)
                 End If
 
                 .DocumentNumber = GetString(currentElement, "documentNumber")

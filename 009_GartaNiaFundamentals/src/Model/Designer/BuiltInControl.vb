@@ -80,8 +80,8 @@ Public Class BuiltInControl
   ''' InvalidCastException if either setting value is not a ColourValue.
   ''' </summary>
   Private Sub UpdateBackgroundColorsFromModel()
-    Dim gr1 = Settings(Setting.SettingEnum.gr1).Value
-    Dim gr2 = Settings(Setting.SettingEnum.gr2).Value
+    Dim gr1 = Settings.AllSettings(Setting.SettingEnum.gr1).Value
+    Dim gr2 = Settings.AllSettings(Setting.SettingEnum.gr2).Value
 
     Me.BackColor = CType(gr1, Setting.ColourValue).Color(Setting.TypeSetting.UserSetting)
     Me.BackColor2 = CType(gr2, Setting.ColourValue).Color(Setting.TypeSetting.UserSetting)
@@ -714,7 +714,7 @@ Public Class BuiltInControl
     all = Model.Currency.Currency.LoadAll(Me.Provider)
     If (Not all Is Nothing) AndAlso all.Count > 0 AndAlso value > 0 Then
 
-      For Each currency In all
+      For Each currency As Model.Currency.Currency In all
         If (Not currency Is Nothing) AndAlso (currency.CurrencyId = value) Then
           Return currency.DisplayName(CurrencyPartNameToShow)
         End If
@@ -735,7 +735,7 @@ Public Class BuiltInControl
     all = Model.Currency.Currency.LoadAll(Me.Provider)
     If (Not all Is Nothing) AndAlso all.Count > 0 AndAlso (Not String.IsNullOrEmpty(value)) Then
 
-      For Each currency In all
+      For Each currency As Model.Currency.Currency In all
         ' Matching ignores case by lowering both sides, and the first currency with an equal
         ' display name wins.
         If (Not currency Is Nothing) AndAlso (currency.DisplayName(CurrencyPartNameToShow).ToLower = value.ToLower) Then

@@ -471,6 +471,34 @@ Namespace Model.HierachyItems
         End Function
 
         ''' <summary>
+        ''' The tree node of a document, file, folder, unit or unit folder item of the organisation
+        ''' hierarchy, with the item's id, name, type and parent; Nothing for any other item.
+        ''' </summary>
+        Public Shared Function ConvertHierarchyItemToNodeBase(provider As Provider, hierarchyItem As HierarchyItem) As Model.Nodes.NodeBase
+            If hierarchyItem Is Nothing Then Return Nothing
+            Dim node As Model.Nodes.NodeBase
+            Select Case hierarchyItem.Type
+                Case NodeType.Document, NodeType.DocumentShortCut
+                    node = New Model.Nodes.Document(provider)
+                Case NodeType.File, NodeType.FileShortCut
+                    node = New Model.Nodes.File(provider)
+                Case NodeType.FileFolder
+                    node = New Model.Nodes.FileFolder(provider)
+                Case NodeType.OU
+                    node = New Model.Nodes.OU(provider)
+                Case NodeType.OUFolder
+                    node = New Model.Nodes.OUFolder(provider)
+                Case Else
+                    Return Nothing
+            End Select
+            node.Id = hierarchyItem.Id
+            node.Name = hierarchyItem.DisplayName
+            node.NodeType = hierarchyItem.Type
+            node.Parent = hierarchyItem.ParentId
+            Return node
+        End Function
+
+        ''' <summary>
         ''' The regular converter is tried first. This File handling applies only when that returns
         ''' Nothing, and any other type still yields Nothing.
         ''' </summary>

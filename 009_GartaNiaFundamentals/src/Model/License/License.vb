@@ -1498,6 +1498,16 @@ Public Class License
     Return _GetLicense
   End Function
 
+  ''' <summary>
+  ''' The licence from the settings, as the overload with the check results gives it; the
+  ''' results of the key check are not handed back (Nothing when the key does not pass).
+  ''' </summary>
+  Public Shared Function GetLicense(ByVal provider As Model.Provider) As License
+    Dim typeCorrectLicenseKey As TypeCorrectLicenseKey = TypeCorrectLicenseKey.Unknown
+    Dim errorText As String = String.Empty
+    Return GetLicense(provider, typeCorrectLicenseKey, errorText)
+  End Function
+
   Public Shared Sub ClearGetLicense()
     _GetLicense = Nothing
   End Sub

@@ -630,7 +630,7 @@ Namespace Model.Merge
             _ModelFile = file
             ' Calls Merge.File explicitly because the parameter named file shadows the File type
             ' inside this constructor.
-            _ModelParentFile = Merge.File.LoadById(Me.Provider, _ModelFile.ParentFileId, False, False, True, True, False, False)
+            _ModelParentFile = Model.File.LoadById(Me.Provider, _ModelFile.ParentFileId, False, False, True, True, False, False)
             Me.Document = Nothing
             Me.TableId = Enums.TableId.OtherId
             Me.RecordId = -1

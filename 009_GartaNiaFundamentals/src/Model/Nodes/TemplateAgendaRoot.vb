@@ -64,7 +64,7 @@ Namespace Model.Nodes
                 Return False
             End If
 
-            Dim ext As String = GartaNia.Fundamentals.Functions.IO.Path.GetExtension(fileName)
+            Dim ext As String = System.IO.Path.GetExtension(fileName)
 
             If (Not String.IsNullOrEmpty(ext)) AndAlso (ext.ToLower = ".docx") Then
                 Return True

@@ -109,6 +109,16 @@ Namespace Model.Part
     ''' With loadIfNotLoaded False only the cached user is returned. A lookup that finds nothing is
     ''' retried on the next loading read.
     ''' </summary>
+    ''' <summary>The user of this part, as part(loadIfNotLoaded): the same value as User(loadIfNotLoaded).</summary>
+    Default Public Property Item(ByVal loadIfNotLoaded As Boolean) As Model.Users.User
+      Get
+        Return User(loadIfNotLoaded)
+      End Get
+      Set(ByVal value As Model.Users.User)
+        User(loadIfNotLoaded) = value
+      End Set
+    End Property
+
     Public Property User(Optional loadIfNotLoaded As Boolean = True) As Model.Users.User
       Get
         If Me._User Is Nothing Then

@@ -19,6 +19,16 @@ Public Class BooleanValue
 	''' <summary>
 	''' Reads or writes a boolean value for one of the levels
 	''' </summary><param name="typeSetting">the level for which the value is to be read or written</param><remarks></remarks>
+	''' <summary>The value at the level typeSetting names, as the default property gives it.</summary>
+	Public Property Item(typeSetting As TypeSetting) As Boolean
+		Get
+			Return Me.Value(typeSetting)
+		End Get
+		Set(value As Boolean)
+			Me.Value(typeSetting) = value
+		End Set
+	End Property
+
 	Default Public Overloads Property Value(typeSetting As TypeSetting) As Boolean
 		Get
 			Dim valueString As String

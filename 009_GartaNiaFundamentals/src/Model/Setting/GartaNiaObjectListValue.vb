@@ -111,7 +111,7 @@ Public Class GartaNiaObjectListValue(Of T As Class)
                             ' Each loaded item is converted to T by the loop variable, so T must
                             ' be DocumentType or a type it derives from. Otherwise the loop
                             ' throws, where the TryCast loops in other branches would add Nothing.
-                            For Each f As T In Types
+                            For Each f As T In Types.Cast(Of T)()
                                 If f IsNot Nothing Then
                                     listValue.Add(f)
                                 End If
@@ -121,7 +121,7 @@ Public Class GartaNiaObjectListValue(Of T As Class)
                         list = listValue
 
                     Case SettingEnum.Countries_AllCountries
-                        Dim Types As GartaNiaObjectList(Of Global.GartaNia.Fundamentals.Model.AddressBook.Country) = Global.GartaNia.Fundamentals.Model.AddressBook.Country.LoadAll(provider)
+                        Dim Types As GartaNiaObjectList(Of Global.GartaNia.Fundamentals.Model.AddressBook.Country) = Global.GartaNia.Fundamentals.Model.AddressBook.Country.LoadAll(provider, False)
                         ' A Nothing result is replaced by an empty list so that the Insert below
                         ' still works. The list then holds only the extra entry.
                         If Types Is Nothing Then Types = New GartaNiaObjectList(Of Global.GartaNia.Fundamentals.Model.AddressBook.Country)
@@ -181,7 +181,7 @@ Public Class GartaNiaObjectListValue(Of T As Class)
                             ' The items are PseudoTuple(Of Integer, String) values converted to T,
                             ' so these settings need T to be that tuple type. T1Prop holds the
                             ' LCID and T2Prop the display name.
-                            For Each f As T In cultureInfos
+                            For Each f As T In cultureInfos.Cast(Of T)()
                                 If f IsNot Nothing Then
                                     listValue.Add(f)
                                 End If
@@ -218,7 +218,7 @@ Public Class GartaNiaObjectListValue(Of T As Class)
                         If listAgendaTemplates IsNot Nothing AndAlso listAgendaTemplates.Count > 0 Then
                             ' As with the culture list, T must be PseudoTuple(Of Integer, String)
                             ' here. T1Prop is the template id and T2Prop the template name.
-                            For Each f As T In listAgendaTemplates
+                            For Each f As T In listAgendaTemplates.Cast(Of T)()
                                 If f IsNot Nothing Then
                                     listValue.Add(f)
                                 End If
@@ -252,7 +252,7 @@ Public Class GartaNiaObjectListValue(Of T As Class)
                         If listPseudoTupleList IsNot Nothing AndAlso listPseudoTupleList.Count > 0 Then
                             ' All three sources yield PseudoTuple(Of Integer, String), so T must
                             ' be that type for these settings.
-                            For Each f As T In listPseudoTupleList
+                            For Each f As T In listPseudoTupleList.Cast(Of T)()
                                 If f IsNot Nothing Then
                                     listValue.Add(f)
                                 End If
@@ -432,6 +432,16 @@ Public Class GartaNiaObjectListValue(Of T As Class)
     ''' <summary>
     ''' User reads pass onlyForComboboxPref to the base class, while admin reads never do.
     ''' </summary>
+    ''' <summary>The value at the level typeSetting names, as the default property gives it.</summary>
+    Public Property Item(ByVal typeSetting As TypeSetting) As Integer
+        Get
+            Return Me.Value(typeSetting)
+        End Get
+        Set(value As Integer)
+            Me.Value(typeSetting) = value
+        End Set
+    End Property
+
     Default Public Property Value(ByVal typeSetting As TypeSetting, Optional ByVal onlyForComboboxPref As Boolean = False) As Integer
         Get
             Dim valueString As String

@@ -9,6 +9,16 @@ Namespace Model.Setting
       MyBase.New(provider, setting, valueString, valueUserString)
     End Sub
 
+    ''' <summary>The value at the level typeSetting names, as the default property gives it.</summary>
+    Public Property Item(typeSetting As TypeSetting) As Integer
+      Get
+        Return Me.Value(typeSetting)
+      End Get
+      Set(value As Integer)
+        Me.Value(typeSetting) = value
+      End Set
+    End Property
+
     Default Public Overloads Property Value(typeSetting As TypeSetting) As Integer
       Get
         Dim settingValue As String

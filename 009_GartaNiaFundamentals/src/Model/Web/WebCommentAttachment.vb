@@ -135,7 +135,7 @@ Namespace Model.Web
             Get
                 ' Loaded on first read and cached. Changing WebFileId afterwards does not refresh
                 ' the cached file. If LoadById returns Nothing, every read tries the load again.
-                If _WebFile Is Nothing Then _WebFile = WebFile.LoadById(Provider, WebFileId, String.Empty, String.Empty)
+                If _WebFile Is Nothing Then _WebFile = Global.GartaNia.Fundamentals.Model.Web.WebFile.LoadById(Provider, WebFileId, String.Empty, String.Empty)
                 Return _WebFile
             End Get
         End Property

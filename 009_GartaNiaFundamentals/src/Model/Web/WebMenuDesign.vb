@@ -879,7 +879,7 @@ Namespace Model.Web
                 ' the id. The id is digits only, so building the pattern from it adds no regex
                 ' syntax.
                 Dim srcReplacement As New Regex("(?<=<img\b[^>]*src\s*=\s*['""]~/fs/)" & replacement & "(?=\.[^'""]*['""])", RegexOptions.IgnoreCase)
-                buffer = WebFile.LoadById(provider, webFileId, True, String.Empty, String.Empty)
+                buffer = Global.GartaNia.Fundamentals.Model.Web.WebFile.LoadById(provider, webFileId, True, String.Empty, String.Empty)
                 ' When no file has this id, the Else branch replaces every matching id with an
                 ' empty string. The img tag itself stays in the template.
                 If buffer IsNot Nothing Then

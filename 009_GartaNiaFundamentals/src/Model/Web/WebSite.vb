@@ -856,14 +856,14 @@ Namespace Model.Web
 
             If published Then
                 If String.IsNullOrEmpty(Me.CssPath) = False Then
-                    Dim themeCss As WebFile = WebFile.LoadById(Provider, System.Convert.ToInt32(Me.CssPath), appRoot, relativePath)
+                    Dim themeCss As WebFile = Global.GartaNia.Fundamentals.Model.Web.WebFile.LoadById(Provider, System.Convert.ToInt32(Me.CssPath), appRoot, relativePath)
                     If themeCss IsNot Nothing Then
                         Return themeCss.GetVirtualPath(relativePath)
                     End If
                 End If
             Else
                 If String.IsNullOrEmpty(Me.CssPathDraft) = False Then
-                    Dim themeCssDraft As WebFile = WebFile.LoadById(Provider, System.Convert.ToInt32(Me.CssPathDraft), appRoot, relativePath)
+                    Dim themeCssDraft As WebFile = Global.GartaNia.Fundamentals.Model.Web.WebFile.LoadById(Provider, System.Convert.ToInt32(Me.CssPathDraft), appRoot, relativePath)
                     If themeCssDraft IsNot Nothing Then
                         Return themeCssDraft.GetVirtualPath(relativePath)
                     End If

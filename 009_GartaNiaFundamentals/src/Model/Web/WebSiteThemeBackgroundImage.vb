@@ -204,7 +204,7 @@ Namespace Model.Web
         ' Changing WebFileId later does not reload it. If the load returns Nothing, it is tried
         ' again on the next read.
         If _WebFile Is Nothing AndAlso WebFileId > 0 Then
-          _WebFile = WebFile.LoadById(Provider, WebFileId, String.Empty, String.Empty)
+          _WebFile = Global.GartaNia.Fundamentals.Model.Web.WebFile.LoadById(Provider, WebFileId, String.Empty, String.Empty)
         End If
         Return _WebFile
       End Get
@@ -351,7 +351,7 @@ Namespace Model.Web
     ''' </summary>
     Public Shared Sub AppenBackgroundImagesToXmlElement(provider As Provider, ByRef currentXmlElement As System.Xml.XmlElement, ByRef webStyleSheetXmlDocument As System.Xml.XmlDocument, ByRef webFileListToExplort As List(Of WebFile), backgroundImages As GartaNiaObjectList(Of WebSiteThemeBackgroundImage))
       For Each webSiteThemeBackgroundImage As WebSiteThemeBackgroundImage In backgroundImages
-        Dim webFile As WebFile = WebFile.LoadById(provider, webSiteThemeBackgroundImage.WebFileId, True, String.Empty, String.Empty)
+        Dim webFile As WebFile = Global.GartaNia.Fundamentals.Model.Web.WebFile.LoadById(provider, webSiteThemeBackgroundImage.WebFileId, True, String.Empty, String.Empty)
 
         Dim xmlFragment As System.Xml.XmlDocumentFragment = webStyleSheetXmlDocument.CreateDocumentFragment()
         xmlFragment.InnerXml = webSiteThemeBackgroundImage.ExportToXml(provider, webStyleSheetXmlDocument)

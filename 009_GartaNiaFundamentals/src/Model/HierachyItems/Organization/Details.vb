@@ -14,6 +14,42 @@ Namespace Model.HierachyItems.Organization
                 Return _Details
             End Get
         End Property
+
+        ''' <summary>The id of the e-mail group the mail belongs to; 0 when it is in none.</summary>
+        Public Property InEmailGroup As Integer
+
+        ''' <summary>The subject of the mail (EmailSubject).</summary>
+        Public ReadOnly Property Subject As String
+            Get
+                Return EmailSubject
+            End Get
+        End Property
+
+        ''' <summary>The document's latest version, from the full document.</summary>
+        Public ReadOnly Property CurrentVersion As Model.DocumentVersion
+            Get
+                If Details Is Nothing Then Return Nothing
+                Return Details.LatestVersion
+            End Get
+        End Property
+
+        ''' <summary>
+        ''' A new document record with the item's fields, as File.ConvertToFile makes one for a file:
+        ''' id, custom data, description, extension, file, type, dates and offline flag.
+        ''' </summary>
+        Public Function ConvertToDocument() As Model.Document
+            Dim doc As Model.Document = Model.Document.Create(Me.Provider)
+            doc.Id = Me.Id
+            doc.CustomData = Me.CustomData
+            doc.Description = Me.Description
+            doc.Extension = Me.Extension
+            doc.FileId = Me.FileId
+            doc.DocumentTypeId = Me.DocumentTypeId
+            doc.Created = Me.Created
+            doc.LastEdited = Me.LastEdited
+            doc.IsOffline = Me.IsOffline
+            Return doc
+        End Function
     End Class
 
     ''' <summary>

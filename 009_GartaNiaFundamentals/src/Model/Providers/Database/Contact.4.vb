@@ -40,7 +40,7 @@ Namespace Model.Providers.Database
                 If contact IsNot Nothing Then
                     Dim customData = contact.CustomData
                     If includeCustomFields Then
-                        customFieldValues = Explorers.ObjectCustomFieldValue.LoadByObjectId(DatabaseProvider, contact.ContactId, TableId.contact)
+                        customFieldValues = Global.GartaNia.Fundamentals.Model.Explorers.ObjectCustomFieldValue.LoadByObjectId(DatabaseProvider, contact.ContactId, TableId.contact)
                     End If
                     If customFieldValues IsNot Nothing AndAlso customFieldValues.Count > 0 Then
                         For Each item As GartaNia.Fundamentals.Model.Explorers.ObjectCustomFieldValue In customFieldValues

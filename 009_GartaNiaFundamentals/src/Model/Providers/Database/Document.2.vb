@@ -323,7 +323,7 @@ Namespace Model.Providers.Database
 
                     ' A MailListId of 0 or below skips the lookup even when loadMailList is set.
                     If loadMailList AndAlso document.MailListId > 0 Then
-                        document.DocumentMailList = MailList.DocumentMailList.LoadByDocumentId(Me.Provider, document.Id)
+                        document.DocumentMailList = Global.GartaNia.Fundamentals.Model.MailList.DocumentMailList.LoadByDocumentId(Me.Provider, document.Id)
                     End If
 
                     document.Subjects = Me.Provider.Subject.LoadSubjectListForObject(document.Id, TableId.Document)

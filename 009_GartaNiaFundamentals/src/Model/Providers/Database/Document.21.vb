@@ -72,7 +72,7 @@ Namespace Model.Providers.Database
 				' The license is fetched on first access and cached for this instance; if the
 				' lookup returns Nothing, it is tried again on the next access.
 				If _License Is Nothing Then
-					_License = Model.License.License.GetLicense(DatabaseProvider)
+					_License = Global.GartaNia.Fundamentals.Model.License.License.GetLicense(DatabaseProvider)
 				End If
 				Return _License
 			End Get

@@ -298,14 +298,14 @@ Namespace Model.Providers.Database
                 Else
                     cmd.Parameters.Add("@ReportTemplateIdList", SqlDbType.NVarChar).Value = ""
                 End If
-                If fileType.RelatedTemplates IsNot Nothing Then
-                    cmd.Parameters.Add("@RelatedTemplateIdList", SqlDbType.NVarChar).Value = fileType.RelatedTemplates.GetIdsToString
+                If fileType.RelatedTemplates(False) IsNot Nothing Then
+                    cmd.Parameters.Add("@RelatedTemplateIdList", SqlDbType.NVarChar).Value = fileType.RelatedTemplates(False).GetIdsToString
                 Else
                     cmd.Parameters.Add("@RelatedTemplateIdList", SqlDbType.NVarChar).Value = ""
                 End If
 
-                If fileType.RelatedDocumentRegistrationTypes IsNot Nothing Then
-                    cmd.Parameters.Add("@RelatedDocumentRegistrationTypeIdList", SqlDbType.NVarChar).Value = fileType.RelatedDocumentRegistrationTypes.GetIdsToString
+                If fileType.RelatedDocumentRegistrationTypes(False) IsNot Nothing Then
+                    cmd.Parameters.Add("@RelatedDocumentRegistrationTypeIdList", SqlDbType.NVarChar).Value = fileType.RelatedDocumentRegistrationTypes(False).GetIdsToString
                 Else
                     cmd.Parameters.Add("@RelatedDocumentRegistrationTypeIdList", SqlDbType.NVarChar).Value = ""
                 End If

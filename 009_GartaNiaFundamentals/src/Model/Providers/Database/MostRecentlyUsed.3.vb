@@ -67,9 +67,9 @@ Partial Public Class MostRecentlyUsed
 				' Both meta field kinds load their field definition once per row while the reader
 				' is still open, so each row costs one extra lookup.
 				If TypeOf ObjectData Is MostRecentlyUsedMetaFields Then
-					DirectCast(ObjectData, MostRecentlyUsedMetaFields).MetaField = MetaForms.Field.LoadByFieldId(DatabaseProvider, ObjectData.RecordId)
+					DirectCast(ObjectData, MostRecentlyUsedMetaFields).MetaField = Global.GartaNia.Fundamentals.Model.MetaForms.Field.LoadByFieldId(DatabaseProvider, ObjectData.RecordId)
 				ElseIf TypeOf ObjectData Is MostRecentlyUsedAddressBookSearchMetaFields Then
-					DirectCast(ObjectData, MostRecentlyUsedAddressBookSearchMetaFields).MetaField = MetaForms.Field.LoadByFieldId(DatabaseProvider, ObjectData.RecordId)
+					DirectCast(ObjectData, MostRecentlyUsedAddressBookSearchMetaFields).MetaField = Global.GartaNia.Fundamentals.Model.MetaForms.Field.LoadByFieldId(DatabaseProvider, ObjectData.RecordId)
 				End If
 
 				dl.Add(ObjectData)

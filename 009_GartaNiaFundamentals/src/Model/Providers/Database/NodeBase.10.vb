@@ -155,7 +155,7 @@ Partial Public Class NodeBase
             For Each Item As HierarchyItem In hierarchy
                 ' Items that are not OU folders are skipped without error. An all-skipped search
                 ' gives an empty list.
-                If TypeOf (Item) Is OrganizationalUnitFolder Then
+                If TypeOf (Item) Is HierachyItems.Organization.OrganizationalUnitFolder Then
                     oueFolderNode = Model.Nodes.OUFolder.Create(DatabaseProvider)
                     oueFolderNode.Id = Item.Id
                     'Set Parent to match folder list
@@ -169,7 +169,7 @@ Partial Public Class NodeBase
                     oueFolderNode.Path = Model.PathElement.GetPathString(DatabaseProvider, Item.Id, NodeType.FileFolder, False, False)
 
                     With CType(oueFolderNode, Model.Nodes.OUFolder)
-                        .OUID = CType(Item, OrganizationalUnitFolder).OUId
+                        .OUID = CType(Item, HierachyItems.Organization.OrganizationalUnitFolder).OUId
                     End With
 
                     fullNodeList.Add(oueFolderNode)
@@ -398,7 +398,7 @@ Partial Public Class NodeBase
         Dim nodeList As GartaNiaObjectList(Of Model.Nodes.NodeBase) = New GartaNiaObjectList(Of Model.Nodes.NodeBase)()
 
         ' A Nothing result, or zero groups, returns an empty list.
-        Dim groupList As GartaNiaObjectList(Of Group) = GartaNia.Fundamentals.Model.Users.Group.LoadOrganizationalUnitsForCurrentUser(Provider)
+        Dim groupList As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Users.Group) = GartaNia.Fundamentals.Model.Users.Group.LoadOrganizationalUnitsForCurrentUser(Provider)
 
         If groupList IsNot Nothing Then
             ' Collapse the OU node if the current user only belongs to one OU (don't show the OU node)
@@ -407,7 +407,7 @@ Partial Public Class NodeBase
                 ' replaces the empty list.
                 nodeList = FillMyOrganizationalUnitFiles(groupList(0).GroupId)
             Else
-                For Each Item As Group In groupList
+                For Each Item As GartaNia.Fundamentals.Model.Users.Group In groupList
                     Dim loadedGroupNode As GroupNode = GroupNode.Create(Provider, Item)
 
                     loadedGroupNode.NodeKind = NodeKind.OrganizationalUnit

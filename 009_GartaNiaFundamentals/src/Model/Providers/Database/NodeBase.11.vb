@@ -57,8 +57,8 @@ Partial Public Class NodeBase
             While tempDr.Read()
                 Select Case CType(tempDr.nodeType, Enums.NodeType)
                     Case Enums.NodeType.Document, Enums.NodeType.DocumentShortCut
-                        newNode = New Document(DatabaseProvider)
-                        With CType(newNode, Document)
+                        newNode = New Model.Nodes.Document(DatabaseProvider)
+                        With CType(newNode, Model.Nodes.Document)
                             If CType(tempDr.nodeType, Enums.NodeType) = Enums.NodeType.DocumentShortCut Then
                                 .IsShortCut = True
                             End If
@@ -91,8 +91,8 @@ Partial Public Class NodeBase
                             .NodeType = Enums.NodeType.FileShortCut
                         End With
                     Case Enums.NodeType.FileFolder
-                        newNode = New FileFolder(DatabaseProvider)
-                        With CType(newNode, FileFolder)
+                        newNode = New Model.Nodes.FileFolder(DatabaseProvider)
+                        With CType(newNode, Model.Nodes.FileFolder)
                             .IsOffline = tempDr.IsOffline
 
                             If .IsOffline Then
@@ -108,12 +108,12 @@ Partial Public Class NodeBase
                     Case Enums.NodeType.OU
                         newNode = New OU(DatabaseProvider)
                     Case Enums.NodeType.OUFolder
-                        newNode = New OUFolder(DatabaseProvider)
-                        DirectCast(newNode, OUFolder).OUID = -1
+                        newNode = New Model.Nodes.OUFolder(DatabaseProvider)
+                        DirectCast(newNode, Model.Nodes.OUFolder).OUID = -1
                     Case Enums.NodeType.TemplateOU
                         newNode = New TemplateOU(DatabaseProvider)
                     Case Enums.NodeType.TemplateOUFolder
-                        newNode = New TemplateFolder(DatabaseProvider)
+                        newNode = New Model.Nodes.TemplateFolder(DatabaseProvider)
                     Case Enums.NodeType.TemplateMailFolder, Enums.NodeType.TemplateMailFolder_New
                         newNode = New TemplateMailFolder(DatabaseProvider)
                     Case Enums.NodeType.TemplateReportFolder, Enums.NodeType.TemplateReportFolder_New
@@ -123,7 +123,7 @@ Partial Public Class NodeBase
                     Case Enums.NodeType.TemplateFileType
                         newNode = New TemplateFileType(DatabaseProvider)
                     Case Enums.NodeType.FormFolder
-                        newNode = New FormFolder(DatabaseProvider)
+                        newNode = New Model.Nodes.FormFolder(DatabaseProvider)
                     Case Enums.NodeType.FavouriteFolder
                         newNode = New FavouriteFolderNode(DatabaseProvider)
                     Case Enums.NodeType.PhraseLibraryFolder, Enums.NodeType.PhraseLibraryFolder_Shared
@@ -175,7 +175,7 @@ Partial Public Class NodeBase
 
         Dim tempDr As GetLevelDNWECases = Nothing
         Try
-            Dim user As User = Nothing
+            Dim user As GartaNia.Fundamentals.Model.Users.User = Nothing
 
             ' user may stay Nothing. It is passed as is to the label lookups below.
             If Provider IsNot Nothing AndAlso Provider.CurrentUser IsNot Nothing Then

@@ -396,7 +396,7 @@ Namespace Model.Providers.Database
                         Case NodeType.OU
                             currentNode = New OU(DatabaseProvider)
                         Case NodeType.OUFolder
-                            currentNode = New OUFolder(DatabaseProvider)
+                            currentNode = New Model.Nodes.OUFolder(DatabaseProvider)
                         Case NodeType.TemplateOU
                             currentNode = New TemplateOU(DatabaseProvider)
                         Case NodeType.TemplateFolder
@@ -412,7 +412,7 @@ Namespace Model.Providers.Database
                                     If (TemplateBase.IsPhraseLibraryFolderType(parentType)) Then
                                         currentNode = New TemplatePhraseLibraryFolder(DatabaseProvider)
                                     Else
-                                        currentNode = New TemplateFolder(DatabaseProvider)
+                                        currentNode = New Model.Nodes.TemplateFolder(DatabaseProvider)
                                     End If
                                 End If
                             End If

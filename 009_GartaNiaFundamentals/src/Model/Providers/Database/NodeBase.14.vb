@@ -27,7 +27,7 @@ Namespace Model.Providers.Database
             Else
                 _nodeType = nodeType
             End If
-            For Each pathItem As GartaNia.Fundamentals.Model.PathElement In PathElement.GetTreePath(DatabaseProvider, id, _nodeType, TreeType.Template)
+            For Each pathItem As GartaNia.Fundamentals.Model.PathElement In Global.GartaNia.Fundamentals.Model.PathElement.GetTreePath(DatabaseProvider, id, _nodeType, TreeType.Template)
                 Dim node As Fundamentals.Model.Nodes.NodeBase
                 Select Case pathItem.Type
                     Case NodeType.Template
@@ -44,7 +44,7 @@ Namespace Model.Providers.Database
                         ElseIf Fundamentals.Model.Nodes.TemplateBase.IsPhraseLibraryFolderType(nodeType) Then
                             node = New TemplatePhraseLibraryFolder(DatabaseProvider)
                         Else
-                            node = New TemplateFolder(DatabaseProvider)
+                            node = New Model.Nodes.TemplateFolder(DatabaseProvider)
                         End If
                     Case Else
                         ' In the Template tree, a path element that is neither a template nor a

@@ -49,7 +49,7 @@ Namespace Model.Providers.Database
          ' is served, and every other parent throws below.
          If parentType = NodeType.RootNode OrElse skipRootNode = False Then
             Try
-               Dim allowedContactTypes As GartaNiaObjectList(Of AddressBook.ContactType) = GartaNia.Fundamentals.Model.AddressBook.ContactType.LoadAllAllowed(DatabaseProvider)
+               Dim allowedContactTypes As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.AddressBook.ContactType) = GartaNia.Fundamentals.Model.AddressBook.ContactType.LoadAllAllowed(DatabaseProvider)
                If allowedContactTypes Is Nothing OrElse allowedContactTypes.Count = 0 Then
                   Return record
                End If
@@ -59,7 +59,7 @@ Namespace Model.Providers.Database
                If String.IsNullOrEmpty(contactListString) = False AndAlso contactListString <> "-1" Then
                   contactIds = contactListString.Split(" "c)
                End If
-               For Each contactTypeRecord As AddressBook.ContactType In allowedContactTypes
+               For Each contactTypeRecord As GartaNia.Fundamentals.Model.AddressBook.ContactType In allowedContactTypes
                   If contactIds IsNot Nothing AndAlso contactIds.Count() > 0 Then
                      ' The match compares text, so each id must equal ContactTypeId.ToString()
                      ' exactly, e.g. "07" never matches type 7.
@@ -119,11 +119,11 @@ Namespace Model.Providers.Database
          If parentType = NodeType.RootNode Then
 
             Try
-               Dim allowedContactTypes As GartaNiaObjectList(Of AddressBook.ContactType) = GartaNia.Fundamentals.Model.AddressBook.ContactType.LoadAllAllowed(DatabaseProvider)
+               Dim allowedContactTypes As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.AddressBook.ContactType) = GartaNia.Fundamentals.Model.AddressBook.ContactType.LoadAllAllowed(DatabaseProvider)
                If allowedContactTypes Is Nothing OrElse allowedContactTypes.Count = 0 Then
                   Return record
                End If
-               For Each contactTypeRecord As AddressBook.ContactType In allowedContactTypes
+               For Each contactTypeRecord As GartaNia.Fundamentals.Model.AddressBook.ContactType In allowedContactTypes
                   Dim newItem As ContactTypeItemNode = New ContactTypeItemNode(DatabaseProvider)
                   newItem.Id = contactTypeRecord.ContactTypeId
                   newItem.Name = contactTypeRecord.Description
@@ -141,7 +141,7 @@ Namespace Model.Providers.Database
 
          ElseIf parentType = NodeType.ContactType Then
 
-            Dim records As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.AddressBook.Contact) = Contact.LoadStandaloneContactsByContactTypeId(DatabaseProvider, TableId.Company, parentId, True, False, True, False, True)
+            Dim records As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.AddressBook.Contact) = Global.GartaNia.Fundamentals.Model.AddressBook.Contact.LoadStandaloneContactsByContactTypeId(DatabaseProvider, TableId.Company, parentId, True, False, True, False, True)
 
             For Each contactRecord As GartaNia.Fundamentals.Model.AddressBook.Contact In records
                ' Only company records are kept, which is what makes the cast to Company below
@@ -178,11 +178,11 @@ Namespace Model.Providers.Database
          If parentType = NodeType.RootNode Then
 
             Try
-               Dim allowedContactTypes As GartaNiaObjectList(Of AddressBook.ContactType) = GartaNia.Fundamentals.Model.AddressBook.ContactType.LoadAllAllowed(DatabaseProvider)
+               Dim allowedContactTypes As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.AddressBook.ContactType) = GartaNia.Fundamentals.Model.AddressBook.ContactType.LoadAllAllowed(DatabaseProvider)
                If allowedContactTypes Is Nothing OrElse allowedContactTypes.Count = 0 Then
                   Return record
                End If
-               For Each contactTypeRecord As AddressBook.ContactType In allowedContactTypes
+               For Each contactTypeRecord As GartaNia.Fundamentals.Model.AddressBook.ContactType In allowedContactTypes
                   Dim newItem As ContactTypeItemNode = New ContactTypeItemNode(DatabaseProvider)
                   newItem.Id = contactTypeRecord.ContactTypeId
                   newItem.Name = contactTypeRecord.Description
@@ -387,7 +387,7 @@ Namespace Model.Providers.Database
             returnValue = Contact_Merge(parentId, parentType)
          ElseIf parentType = NodeType.ContactType Then
             'alle bedrijven..
-            Dim records As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.AddressBook.Contact) = Contact.LoadStandaloneContactsByContactTypeId(DatabaseProvider, TableId.Company, parentId, True, True, False, False, True)
+            Dim records As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.AddressBook.Contact) = Global.GartaNia.Fundamentals.Model.AddressBook.Contact.LoadStandaloneContactsByContactTypeId(DatabaseProvider, TableId.Company, parentId, True, True, False, False, True)
             For Each contactRecord As GartaNia.Fundamentals.Model.AddressBook.Contact In records
                If contactRecord.Type = NodeType.Company Then
                   If Contact_AllowEditSynchronizedSetting OrElse String.IsNullOrEmpty(contactRecord.SynchronizeIdentifier) Then
@@ -404,7 +404,7 @@ Namespace Model.Providers.Database
                End If
             Next
             'alle losse personen
-            Dim persons As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.AddressBook.Contact) = Contact.LoadStandaloneContactsByContactTypeId(DatabaseProvider, TableId.Person, parentId, True, False, False, False, True)
+            Dim persons As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.AddressBook.Contact) = Global.GartaNia.Fundamentals.Model.AddressBook.Contact.LoadStandaloneContactsByContactTypeId(DatabaseProvider, TableId.Person, parentId, True, False, False, False, True)
             For Each contactRecord As GartaNia.Fundamentals.Model.AddressBook.Contact In persons
                ' Only person records are kept, so the cast to Person below holds.
                If contactRecord.Type = NodeType.Person Then
@@ -419,7 +419,7 @@ Namespace Model.Providers.Database
                End If
             Next
          ElseIf parentType = NodeType.Company Then
-            Dim records As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.AddressBook.Contact) = Contact.LoadPersonsByCompanyId(DatabaseProvider, parentId)
+            Dim records As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.AddressBook.Contact) = Global.GartaNia.Fundamentals.Model.AddressBook.Contact.LoadPersonsByCompanyId(DatabaseProvider, parentId)
             For Each contactRecord As GartaNia.Fundamentals.Model.AddressBook.Contact In records
                If contactRecord.Type = NodeType.Person Then
                   ' The same rule for synchronized contacts applies to persons inside a company.
@@ -446,8 +446,8 @@ Namespace Model.Providers.Database
       ''' </summary>
       Private Function Country_LoadTreeLevel() As GartaNiaObjectList(Of Model.Nodes.NodeBase)
          Dim record As GartaNiaObjectList(Of Model.Nodes.NodeBase) = New GartaNiaObjectList(Of Model.Nodes.NodeBase)
-         Dim tabs As GartaNiaObjectList(Of Country) = DatabaseProvider.Country.LoadAll(False)
-         For Each record1 As Country In tabs
+         Dim tabs As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.AddressBook.Country) = DatabaseProvider.Country.LoadAll(False)
+         For Each record1 As GartaNia.Fundamentals.Model.AddressBook.Country In tabs
             Dim newItem As CountryNode = New CountryNode(DatabaseProvider)
             newItem.Id = record1.CountryId
             newItem.Name = record1.Name

@@ -509,7 +509,7 @@ Namespace Model.Providers.Database
 
                     Dim tmpNode = New Model.Nodes.FileTypeInnerNode(DatabaseProvider)
 
-                    Dim modelFileType = FileType.LoadById(DatabaseProvider, parentId)
+                    Dim modelFileType = Global.GartaNia.Fundamentals.Model.FileType.LoadById(DatabaseProvider, parentId)
 
                     ' A file type that cannot be loaded is treated as an error rather than giving
                     ' an empty level.
@@ -622,8 +622,8 @@ Namespace Model.Providers.Database
             ' the level is empty.
             If Not parentId = 0 Then
 
-                Dim typeFolder As GartaNiaObjectList(Of FileTypeFolder) = Nothing
-                Dim documents As GartaNiaObjectList(Of FileTypeTemplateDocument) = Nothing
+                Dim typeFolder As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.FileTypeFolder) = Nothing
+                Dim documents As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.FileTypeTemplateDocument) = Nothing
 
                 ' Under the template-folders node the parent id is the file type id, and top-level
                 ' folders are stored with parent type FileType, so the lookup uses FileType.

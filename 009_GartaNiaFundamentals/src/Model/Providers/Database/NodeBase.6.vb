@@ -399,7 +399,7 @@ Namespace Model.Providers.Database
 
             Dim nodeList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Nodes.NodeBase)
 
-            Dim parentPath As GartaNiaObjectList(Of PathElement) = PathElement.GetTreePath(Me.DatabaseProvider, id, nodeType, TreeType.Document_Structure)
+            Dim parentPath As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.PathElement) = Global.GartaNia.Fundamentals.Model.PathElement.GetTreePath(Me.DatabaseProvider, id, nodeType, TreeType.Document_Structure)
 
             For Each prt As GartaNia.Fundamentals.Model.PathElement In parentPath
                 Dim node As JournalItemNode

@@ -345,7 +345,7 @@ Namespace Model.Providers.Database
 				.RecordId = dr.RecordId
 				' The enum casts do no range check. An integer outside the enum is kept as is.
 				.TableId = CType(dr.TableId, TableId)
-				.Type = CType(dr.Type, NoteType)
+				.Type = CType(dr.Type, Enums.NoteType)
 				.Created = dr.Created
 				.Edited = dr.Edited
 				.CreatedBy = dr.CreatedBy
@@ -427,7 +427,7 @@ Namespace Model.Providers.Database
 				.Id = dr.ID
 				.RecordId = dr.RecordId
 				.TableId = CType(dr.TableId, TableId)
-				.Type = CType(dr.Type, NoteType)
+				.Type = CType(dr.Type, Enums.NoteType)
 				.Created = dr.Created
 				.Edited = dr.Edited
 				.CreatedBy = dr.CreatedBy

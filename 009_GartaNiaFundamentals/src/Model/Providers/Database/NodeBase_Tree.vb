@@ -221,7 +221,7 @@ Namespace Model.Providers.Database
                     _LastArchievedLocationColorSettingValue = Model.Setting.Setting.LoadBySettingId(DatabaseProvider, Model.Setting.SettingEnum.LastArchievedOutlookSearchColor)
                 End If
                 If _LastArchievedLocationColorSettingValue Is Nothing Then
-                    _LastArchievedLocationColorSettingValue = Model.Setting.Value.GetDefaultValue(DatabaseProvider, Model.Setting.SettingEnum.LastArchievedOutlookSearchColor)
+                    _LastArchievedLocationColorSettingValue = Global.GartaNia.Fundamentals.Model.Setting.Value.GetDefaultValue(DatabaseProvider, Model.Setting.SettingEnum.LastArchievedOutlookSearchColor)
                 End If
 
                 If Not (_LastArchievedLocationColorSettingValue Is Nothing) Then

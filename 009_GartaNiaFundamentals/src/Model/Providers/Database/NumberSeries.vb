@@ -39,7 +39,7 @@ Namespace Model.Providers.Database
             ' so the Finally below must run even when Read or FillProperties throws.
             dr = New NumberSeriesLoadByType(NumberSeriesLoadByType_DR(type))
             Do While dr.Read()
-               Dim ObjectData As Model.NumberSeries = New Model.NumberSeries(DatabaseProvider, CType(dr.Type, Model.NumberSeries.NumberSeriesType))
+               Dim ObjectData As Model.NumberSeries = New Global.GartaNia.Fundamentals.Model.NumberSeries(DatabaseProvider, CType(dr.Type, Model.NumberSeries.NumberSeriesType))
                FillProperties(ObjectData, dr)
                objects.Add(ObjectData)
             Loop
@@ -83,7 +83,7 @@ Namespace Model.Providers.Database
             dr = New NumberSeriesLoadById(NumberSeriesLoadById_DR(numberSeriesId))
             ' Only the first row is read; any further rows are ignored.
             If dr.Read() Then
-               ObjectData = New Model.NumberSeries(DatabaseProvider, CType(dr.Type, Model.NumberSeries.NumberSeriesType))
+               ObjectData = New Global.GartaNia.Fundamentals.Model.NumberSeries(DatabaseProvider, CType(dr.Type, Model.NumberSeries.NumberSeriesType))
                FillProperties(ObjectData, dr)
             End If
          Finally

@@ -461,7 +461,7 @@ Partial Public Class OrganizationHierachy
             ' no mail-list parts.
             .DailyMailUsersString = String.Empty
             .DailyMailGroupsString = String.Empty
-            Dim documentMailListParts As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MailList.DocumentMailListPart) = MailList.DocumentMailListPart.LoadDailyMailByDocumentId(DatabaseProvider, .Id)
+            Dim documentMailListParts As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MailList.DocumentMailListPart) = Global.GartaNia.Fundamentals.Model.MailList.DocumentMailListPart.LoadDailyMailByDocumentId(DatabaseProvider, .Id)
             If documentMailListParts IsNot Nothing AndAlso documentMailListParts.Count > 0 Then
 
                 Dim documentMailListPartsUsersOnly As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MailList.DocumentMailListPart) = Global.GartaNia.Fundamentals.Model.MailList.DocumentMailListPart.GetAssignedUsersParts(documentMailListParts)

@@ -44,8 +44,8 @@ Namespace Model.Providers.Database
             ' When this admin setting is off, allCustomFields stays Nothing. Custom values then
             ' come only from the lazy extraction in the column loop.
             Dim loadCustomField As Boolean = DirectCast(Settings.AllSettings(SettingEnum.USE_EXTENDED_SEARCHABLE_CUSTOM_DATA).Value, BooleanValue)(TypeSetting.AdminSetting)
-            Dim doc As Document = Nothing
-            Dim f As File = Nothing
+            Dim doc As GartaNia.Fundamentals.Model.Document = Nothing
+            Dim f As GartaNia.Fundamentals.Model.File = Nothing
 
             If Not columns Is Nothing AndAlso columns.Count > 0 Then
 
@@ -79,7 +79,7 @@ Namespace Model.Providers.Database
                         doc = document.ConvertToDocument()
 
                         If loadCustomField Then
-                            allCustomFields = Explorers.ObjectCustomFieldValue.LoadByObjectId(databaseProvider, document.Id,
+                            allCustomFields = Global.GartaNia.Fundamentals.Model.Explorers.ObjectCustomFieldValue.LoadByObjectId(databaseProvider, document.Id,
                                                                                              TableId.Documents)
                         End If
 
@@ -116,7 +116,7 @@ Namespace Model.Providers.Database
                         f = file.ConvertToFile()
 
                         If loadCustomField Then
-                            allCustomFields = Explorers.ObjectCustomFieldValue.LoadByObjectId(databaseProvider, file.Id, TableId.Files)
+                            allCustomFields = Global.GartaNia.Fundamentals.Model.Explorers.ObjectCustomFieldValue.LoadByObjectId(databaseProvider, file.Id, TableId.Files)
                         End If
 
                         If Not allCustomFields Is Nothing AndAlso allCustomFields.Count > 0 Then

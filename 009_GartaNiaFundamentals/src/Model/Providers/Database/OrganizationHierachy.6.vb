@@ -87,7 +87,7 @@ Namespace Model.Providers.Database
 					Next
 					If fieldNameList.Count > 0 Then
 						' Names go as one semicolon list, e.g. "subject;sender".
-						metaFieldsList = MetaForms.Field.LoadByNameList(provider, String.Join(";", fieldNameList.ToArray), Nothing)
+						metaFieldsList = Global.GartaNia.Fundamentals.Model.MetaForms.Field.LoadByNameList(provider, String.Join(";", fieldNameList.ToArray), Nothing)
 						If metaFieldsList IsNot Nothing Then
 							For Each metaField In metaFieldsList
 								For Each column In columns

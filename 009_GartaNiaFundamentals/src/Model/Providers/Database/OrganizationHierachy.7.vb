@@ -296,7 +296,7 @@ Namespace Model.Providers.Database
             ' for a duplicate.
             Dim output = delimiter
 
-            Dim doc As GartaNia.Fundamentals.Model.Document
+            Dim doc As HierachyItems.Organization.Document
 
             ' the criteria is set to cut off the email adress with the variance's in display name
             Dim onlyNameAndNoMailFilterCriteria = "\(.*\)"

@@ -268,7 +268,7 @@ Namespace Model.Providers.Database
 
                 .DailyMailUsersString = String.Empty
                 .DailyMailGroupsString = String.Empty
-                Dim dailyMailLists As Fundamentals.Model.GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MailList.DocumentMailListPart) = MailList.DocumentMailListPart.LoadDailyMailByDocumentId(Me.DatabaseProvider, .Id)
+                Dim dailyMailLists As Fundamentals.Model.GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MailList.DocumentMailListPart) = Global.GartaNia.Fundamentals.Model.MailList.DocumentMailListPart.LoadDailyMailByDocumentId(Me.DatabaseProvider, .Id)
                 If dailyMailLists IsNot Nothing AndAlso dailyMailLists.Count > 0 Then
                     Dim userDailyMailLists As Fundamentals.Model.GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MailList.DocumentMailListPart) = Global.GartaNia.Fundamentals.Model.MailList.DocumentMailListPart.GetAssignedUsersParts(dailyMailLists)
                     If userDailyMailLists IsNot Nothing AndAlso userDailyMailLists.Count > 0 Then

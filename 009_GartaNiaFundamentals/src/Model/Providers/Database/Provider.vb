@@ -809,7 +809,7 @@ Namespace Model.Providers.Database
         End Property
 #End Region
 #Region "Indexing"
-        Private _DocumentIndexing As GartaNia.Fundamentals.Model.Indexing.DocumentIndexing
+        Private _DocumentIndexing As Providers.Indexing.DocumentIndexing
         Public Overrides ReadOnly Property DocumentIndexing() As Providers.Indexing.DocumentIndexing
             Get
                 If _DocumentIndexing Is Nothing Then
@@ -818,7 +818,7 @@ Namespace Model.Providers.Database
                 Return _DocumentIndexing
             End Get
         End Property
-        Private _UnusedIndexes As GartaNia.Fundamentals.Model.Indexing.UnusedIndexes
+        Private _UnusedIndexes As Providers.Indexing.UnusedIndexes
         Public Overrides ReadOnly Property UnusedIndexes() As Providers.Indexing.UnusedIndexes
             Get
                 If _UnusedIndexes Is Nothing Then
@@ -827,7 +827,7 @@ Namespace Model.Providers.Database
                 Return _UnusedIndexes
             End Get
         End Property
-        Private _DocumentIndexData As GartaNia.Fundamentals.Model.Indexing.DocumentIndexData
+        Private _DocumentIndexData As Providers.Indexing.DocumentIndexData
         Public Overrides ReadOnly Property DocumentIndexData() As Providers.Indexing.DocumentIndexData
             Get
                 If _DocumentIndexData Is Nothing Then
@@ -836,7 +836,7 @@ Namespace Model.Providers.Database
                 Return _DocumentIndexData
             End Get
         End Property
-        Private _DocumentIndexError As GartaNia.Fundamentals.Model.Indexing.DocumentIndexError
+        Private _DocumentIndexError As Providers.Indexing.DocumentIndexError
         Public Overrides ReadOnly Property DocumentIndexError() As Providers.Indexing.DocumentIndexError
             Get
                 If _DocumentIndexError Is Nothing Then
@@ -1142,22 +1142,22 @@ Namespace Model.Providers.Database
         End Property
 #End Region
 #Region "User"
-        Private _User As GartaNia.Fundamentals.Model.Users.User
+        Private _User As Providers.Users.User
         Public Overrides ReadOnly Property User() As Providers.Users.User
             Get
                 If _User Is Nothing Then
-                    _User = New GartaNia.Fundamentals.Model.Users.User(Me)
+                    _User = New Providers.Database.User(Me)
                 End If
                 Return _User
             End Get
         End Property
 #End Region
 #Region "Group"
-        Private _Group As GartaNia.Fundamentals.Model.Users.Group
+        Private _Group As Providers.Users.Group
         Public Overrides ReadOnly Property Group() As Providers.Users.Group
             Get
                 If _Group Is Nothing Then
-                    _Group = New GartaNia.Fundamentals.Model.Users.Group(Me)
+                    _Group = New Providers.Database.Group(Me)
                 End If
                 Return _Group
             End Get
@@ -1254,7 +1254,7 @@ Namespace Model.Providers.Database
         End Property
 #End Region
 #Region "Localization"
-        Private _Label As GartaNia.Fundamentals.Model.Localization.Label
+        Private _Label As Providers.Localization.Label
         Public Overrides ReadOnly Property Label() As Providers.Localization.Label
             Get
                 If _Label Is Nothing Then
@@ -1263,7 +1263,7 @@ Namespace Model.Providers.Database
                 Return _Label
             End Get
         End Property
-        Private _LabelItem As GartaNia.Fundamentals.Model.Localization.LabelItem
+        Private _LabelItem As Providers.Localization.LabelItem
         Public Overrides ReadOnly Property LabelItem() As Providers.Localization.LabelItem
             Get
                 If _LabelItem Is Nothing Then
@@ -1272,7 +1272,7 @@ Namespace Model.Providers.Database
                 Return _LabelItem
             End Get
         End Property
-        Private _CustomLabelItem As GartaNia.Fundamentals.Model.Localization.CustomLabelItem
+        Private _CustomLabelItem As Providers.Localization.CustomLabelItem
         Public Overrides ReadOnly Property CustomLabelItem() As Providers.Localization.CustomLabelItem
             Get
                 If _CustomLabelItem Is Nothing Then
@@ -1281,7 +1281,7 @@ Namespace Model.Providers.Database
                 Return _CustomLabelItem
             End Get
         End Property
-        Private _CustomLabelItemChangeLog As GartaNia.Fundamentals.Model.Localization.CustomLabelItemChangeLog
+        Private _CustomLabelItemChangeLog As Providers.Localization.CustomLabelItemChangeLog
         Public Overrides ReadOnly Property CustomLabelItemChangeLog() As Providers.Localization.CustomLabelItemChangeLog
             Get
                 If _CustomLabelItemChangeLog Is Nothing Then
@@ -1803,7 +1803,7 @@ Namespace Model.Providers.Database
         End Property
 #End Region
 #Region "Country"
-        Private _LicenseManager_Country As GartaNia.Fundamentals.Model.LicenseManager.Country
+        Private _LicenseManager_Country As Providers.LicenseManager.Country
         Public Overrides ReadOnly Property LicenseManager_Country() As Providers.LicenseManager.Country
             Get
                 If _LicenseManager_Country Is Nothing Then

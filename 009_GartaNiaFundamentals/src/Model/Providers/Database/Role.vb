@@ -861,7 +861,7 @@ Namespace Model.Providers.Database
         ''' the item downward.
         ''' </summary>
         Public Overrides Function LoadRolesForItem(ByVal searchQuery As RoleForItemSearchQuery) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Permission.RoleForItemSearchEntry)
-            Dim res As GartaNiaObjectList(Of RoleForItemSearchEntry) = New GartaNiaObjectList(Of RoleForItemSearchEntry)
+            Dim res As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Permission.RoleForItemSearchEntry) = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Permission.RoleForItemSearchEntry)
             Dim dr As Role_LoadRolesForItem = Nothing
 
             Try

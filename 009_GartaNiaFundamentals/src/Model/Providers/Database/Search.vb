@@ -42,7 +42,7 @@ Namespace Model.Providers.Database
 
             Dim dir As PerformSearch_Wrapper
 
-            Dim retVal = New GartaNiaObjectList(Of SearchResult)
+            Dim retVal = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.SearchResult)
             Dim connection As New SqlConnection(DatabaseProvider.ConnectionString)
             Dim command As New SqlCommand("dtSearch_Search", connection)
 
@@ -160,7 +160,7 @@ Namespace Model.Providers.Database
                             sr = New DocumentSearchResult(Provider)
                             sr.DisplayName = dir.displayname
 
-                            Dim currentDocument = New Document(DatabaseProvider)
+                            Dim currentDocument = New GartaNia.Fundamentals.Model.Document(DatabaseProvider)
                             ' Only the first row for a given document id is kept; later rows with
                             ' that id are skipped before anything is added to the results. File
                             ' and folder rows are not checked for repeats.
@@ -171,7 +171,7 @@ Namespace Model.Providers.Database
                                 sqlResultIdList.Add(currentDocument.Id)
                             End If
 
-                            CType(sr, DocumentSearchResult)(True) = currentDocument
+                            CType(sr, DocumentSearchResult).Document(True) = currentDocument
                             CType(sr, DocumentSearchResult).PathToPreviewList = dir.PathToPreviewList
                             CType(sr, DocumentSearchResult).PathToThumbnailList = dir.PathToThumbnailList
 
@@ -426,7 +426,7 @@ Namespace Model.Providers.Database
                 ' The agenda item is loaded only for a positive id; otherwise only AgendaItemId is
                 ' set.
                 If .AgendaItemId > 0 Then
-                    .AgendaItem(False) = Agenda.AgendaItem.LoadById(Provider, .AgendaItemId)
+                    .AgendaItem(False) = Global.GartaNia.Fundamentals.Model.Agenda.AgendaItem.LoadById(Provider, .AgendaItemId)
                 End If
                 .AutomaticDiscardingState = dr.AutomaticDiscardingState
                 .UseAsSource = dr.UseAsSource
@@ -708,7 +708,7 @@ Namespace Model.Providers.Database
             ' and entries for any other table id are ignored. Nothing is applied when there is no
             ' search filter.
             If noiseList IsNot Nothing Then
-                Dim needNoiseList As New GartaNiaObjectList(Of DtSearchNoiseList)
+                Dim needNoiseList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.dtSearch.DtSearchNoiseList)
                 For Each noiseObject In noiseList
                     Select Case noiseObject.TableId
                         Case TableId.DOCUMENT
@@ -1274,7 +1274,7 @@ Namespace Model.Providers.Database
         ''' </summary>
         Private Shared Function GetSynonymString(provider As Model.Provider, ByVal word As String) As String
             Dim returnValue As String = String.Empty
-            Dim synonymList = Synonym.LoadByWord(provider, word)
+            Dim synonymList = Global.GartaNia.Fundamentals.Model.Synonym.LoadByWord(provider, word)
             If (synonymList IsNot Nothing AndAlso synonymList.Count > 0) Then
                 Dim delimiter As String = " OR "
 

@@ -292,7 +292,7 @@ Namespace Model.Providers.Database
                 End If
                 Dim result As UserPreferences
                 If searchNode IsNot Nothing Then
-                    result = UserPreferences.FromXml(DatabaseProvider, searchNode)
+                    result = Global.GartaNia.Fundamentals.Model.Preferences.UserPreferences.FromXml(DatabaseProvider, searchNode)
                 End If
                 ' result is only assigned when a node was found, so an unmatched document ends
                 ' here with Nothing.
@@ -341,7 +341,7 @@ Namespace Model.Providers.Database
                 End If
 
                 ' If FromXml throws, the Catch below turns that into Nothing.
-                Dim result As UserPreferences = UserPreferences.FromXml(DatabaseProvider, searchNode)
+                Dim result As GartaNia.Fundamentals.Model.Preferences.UserPreferences = Global.GartaNia.Fundamentals.Model.Preferences.UserPreferences.FromXml(DatabaseProvider, searchNode)
                 If result Is Nothing Then Return Nothing
 
                 Return TryCast(result, AddressBookSearchUserPreferences)

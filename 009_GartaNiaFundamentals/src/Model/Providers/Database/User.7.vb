@@ -216,7 +216,7 @@ Namespace Model.Providers.Database
         Public Function GetDistributionArchiveLocation(userId As Integer) As GartaNiaObjectList(Of Model.File)
             'Get the distribution archive location from the database, and then instantiate the new file object from this location
             Dim itDr As User_GetDistributionArchiveLocation = Nothing
-            Dim fileList As GartaNiaObjectList(Of File) = New GartaNiaObjectList(Of File)
+            Dim fileList As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.File) = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.File)
             Try
                 itDr = New User_GetDistributionArchiveLocation(User_GetDistributionArchiveLocation_DR(userId))
                 While itDr.Read()

@@ -45,7 +45,7 @@ Namespace Model.Providers.Database
                 Dim OUFolderList As New StringBuilder
                 Dim FileList As New StringBuilder
                 Dim FileFolderList As New StringBuilder
-                Dim histories As New GartaNiaObjectList(Of NodeBase)
+                Dim histories As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Nodes.NodeBase)
                 Dim history As GartaNia.Fundamentals.Model.Nodes.NodeBase
                 Dim nodeTypeId As Integer
 

@@ -1504,7 +1504,7 @@ Public NotInheritable Class Provider
 	''' <summary>
 	''' Created on first read and reused.
 	''' </summary>
-	Private _Icon As GartaNia.Fundamentals.Model.Icon.Icon
+	Private _Icon As Providers.Icon.Icon
 	Public Overrides ReadOnly Property Icon As Providers.Icon.Icon
 		Get
 			If _Icon Is Nothing Then

@@ -267,7 +267,7 @@ Namespace Model.Providers.Database.Explorers
                     ' id the view came in with. A Columns of Nothing skips this whole block and
                     ' leaves stored columns untouched. An empty Columns list deletes every stored
                     ' column of the view.
-                    Dim existingColumns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor) = ExplorerColumnDescriptor.LoadByExplorerViewId(DatabaseProvider, retVal)
+                    Dim existingColumns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor) = Global.GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor.LoadByExplorerViewId(DatabaseProvider, retVal)
 
                     If existingColumns IsNot Nothing Then
                         For Each existingColumn As GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor In existingColumns

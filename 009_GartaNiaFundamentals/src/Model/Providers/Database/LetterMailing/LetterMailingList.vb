@@ -537,7 +537,7 @@ Namespace Model.Providers.Database.LetterMailing
             ' still open. A list of 200 persons therefore makes 400 extra calls, plus the part
             ' lookups.
             objectData.Phones =
-                Phone.LoadByParent(DatabaseProvider, TableId.Person, dr.ContactId)
+                Global.GartaNia.Fundamentals.Model.Users.Phone.LoadByParent(DatabaseProvider, TableId.Person, dr.ContactId)
             objectData.EmailAddresses =
                 EmailAddress.LoadByParent(
                     DatabaseProvider, TableId.Person, dr.ContactId, False)

@@ -76,7 +76,7 @@ Namespace Model.Providers.Database.Menu
                         }
                     ' HotKey is stored as a plain integer and converted to the Keys enum here, so
                     ' the stored value must be a valid key combination.
-                    udmi.KeyData = CType(dr.HotKey, Enums.Keys)
+                    udmi.KeyData = CType(dr.HotKey, System.Windows.Forms.Keys)
                     udmi.ReportId = dr.ReportId
                 End If
             Finally

@@ -45,7 +45,7 @@ Namespace Model.Providers.Database.MetaForms
         ' There is no locking. Two threads arriving here together may both load the licence, and
         ' the later assignment wins.
         If _License Is Nothing Then
-          _License = Model.License.License.GetLicense(DatabaseProvider)
+          _License = Global.GartaNia.Fundamentals.Model.License.License.GetLicense(DatabaseProvider)
         End If
 
         Return _License
