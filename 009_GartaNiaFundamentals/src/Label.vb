@@ -99,4 +99,13 @@ Public Class Label
         Return GetLabelIfAliasExists([alias])
     End Function
 
+    ''' <summary>
+    ''' The text with every alias in it ("@" and the alias name) replaced by its label for the
+    ''' provider's user; the rest of the text stays as it is.
+    ''' </summary>
+    Public Shared Function GetLabelsInText(ByVal text As String, ByVal provider As Model.Provider) As String
+        If String.IsNullOrEmpty(text) OrElse Not text.Contains(ALIAS_START) Then Return text
+        Return System.Text.RegularExpressions.Regex.Replace(text, "@[A-Za-z0-9_.]+", Function(m As System.Text.RegularExpressions.Match) GetLabel(m.Value, provider))
+    End Function
+
 End Class

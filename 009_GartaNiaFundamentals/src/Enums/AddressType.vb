@@ -8,5 +8,7 @@ public enum AddressType
     PersonAddress = 1
     PrimaryPersonAddress = 2
     ParentCompanyAddress = 3
+    ' Further members that callers use, numbered after the last value in order of first use.
+    Business = 4
 End Enum
 End Namespace

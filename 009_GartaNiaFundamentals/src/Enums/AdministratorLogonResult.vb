@@ -8,5 +8,7 @@ Public Enum AdministratorLogonResult As Integer
     WrongOldPassword = 2
     PasswordAlreadyExist = 3
     PasswordNotSet = 4
+    ' Further members that callers use, numbered after the last value in order of first use.
+    Admin = 5
 End Enum
 End Namespace

@@ -7,5 +7,7 @@ public enum CreateDocumentType
     Draft = 0
     Publish = 1
     Custom = 2
+    ' Further members that callers use, numbered after the last value in order of first use.
+    NewVersion = 3
 End Enum
 End Namespace

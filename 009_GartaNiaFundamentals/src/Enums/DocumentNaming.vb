@@ -4,5 +4,7 @@ Namespace Enums
 ''' </summary>
 Public Enum DocumentNaming As Byte
     Year = 0
+    ' Further members that callers use, numbered after the last value in order of first use.
+    ImageNames = 1
 End Enum
 End Namespace

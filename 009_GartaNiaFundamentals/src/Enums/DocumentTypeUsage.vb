@@ -6,5 +6,9 @@ Public Enum DocumentTypeUsage
     Unknown = -1
     General = 0
     Agenda = 1
+    ' Further members that callers use, numbered after the last value in order of first use.
+    FileSign = 2
+    Normal = 3
+    Regular = 4
 End Enum
 End Namespace

@@ -26,6 +26,8 @@ Namespace Enums
         ''' may take 0.
         ''' </summary>
         NotDefined = 0
+        ' The name callers use for no function.
+        None = NotDefined
 
         ' Units
         <Label("@Function.OU_View"), DescriptionItem("@Description_ViewDepartment"), FunctionGroup("@Label_For_OU")> OU_View = 1000

@@ -41,5 +41,13 @@ Public Enum MostRecentlyUsedId
 	''' Runtime ids built on InvoiceAccountBase must stay below 200000000 to be told apart.
 	''' </summary>
 	InvoiceProjectBase = 200000000
+    ' Further members that callers use, numbered after the last value in order of first use.
+    DocumentType = 200000001
+    FileTypefilter = 200000002
+    FunctionIdTypeFilter = 200000003
+    MailsImportFolderLocation = 200000004
+    MailsImportlocation = 200000005
+    Search = 200000006
+    WebApplicationParameter = 200000007
 End Enum
 End Namespace

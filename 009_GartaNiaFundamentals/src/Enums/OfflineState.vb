@@ -9,5 +9,8 @@ Public Enum OfflineState
 	Deleted
 	Unknown
 	CorruptedWhileSynchronization
+	' Further members that callers use, numbered after the last value in order of first use.
+	[ReadOnly] = 5
+	SmartOffline = 6
 End Enum
 End Namespace

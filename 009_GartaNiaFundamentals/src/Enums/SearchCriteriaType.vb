@@ -12,5 +12,8 @@ Public Enum SearchCriteriaType
 	FolderSearchTemplate
 	OUFolderSearchTemplate
 	CommonSearchTemplate
+    ' Further members that callers use, numbered after the last value in order of first use.
+    Email = 8
+    None = 9
 End Enum
 End Namespace

@@ -5,5 +5,7 @@ Namespace Enums
 Public Enum ShortCutType
 	Unknown
 	DocumentLetterMergeSource
+    ' Further members that callers use, numbered after the last value in order of first use.
+    LetterMergeSource = 2
 End Enum
 End Namespace

@@ -4,6 +4,8 @@ Namespace Enums
 ''' </summary>
 Public Enum SortMode
 	NotUse = 0
+	' The name callers use for a column that takes no part in sorting.
+	Undefined = NotUse
 	Asc
 	Desc
 End Enum

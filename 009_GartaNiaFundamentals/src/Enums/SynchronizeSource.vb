@@ -5,6 +5,9 @@ Namespace Enums
 ''' </summary>
 Public Enum SynchronizeSource
 	NoSyncronized = 0
+	' Names callers use for the unsynchronised state.
+	None = NoSyncronized
+	Gartania = NoSyncronized
 	AD = 1
 	TelleRaCRM = 2
 	Navision = 3

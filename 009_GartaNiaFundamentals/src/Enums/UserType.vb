@@ -5,5 +5,7 @@ Namespace Enums
 Public Enum UserType
 	GartaNia = 0
 	Web = 1
+    ' Further members that callers use, numbered after the last value in order of first use.
+    Anonymous = 2
 End Enum
 End Namespace

@@ -87,7 +87,7 @@ Namespace Functions
                 Return dt.ToString("d")
             End If
         End Function
-        Public Shared Function DateToEmailGroupDatePeriod(dt As Date, ByRef startDate As Date, ByRef endDate As Date) As EmailGroupDatePeriod
+        Public Shared Function DateToEmailGroupDatePeriod(dt As Date, Optional ByRef startDate As Date = Nothing, Optional ByRef endDate As Date = Nothing) As EmailGroupDatePeriod
             If dt <= General.MIN_DATE Then
                 Return EmailGroupDatePeriod.Undefined
             End If

@@ -532,7 +532,7 @@ Namespace Model
             ElseIf (folderType = Enums.AgendaCommitteeChild.Agenda) Then
                 ' Fixed items can be deleted only while the meeting is in Plan status, and only
                 ' with the agenda manager function. A missing item or meeting counts as forbidden.
-                If (isFixedAgendaItem = True) AndAlso (agendaItem IsNot Nothing AndAlso agendaItem.Meeting IsNot Nothing AndAlso agendaItem.Meeting.Status = Model.Agenda.AgendaMeetingStatus.Plan) Then
+                If (isFixedAgendaItem = True) AndAlso (agendaItem IsNot Nothing AndAlso agendaItem.Meeting(True) IsNot Nothing AndAlso agendaItem.Meeting(True).Status = Model.Agenda.AgendaMeetingStatus.Plan) Then
                     agendaFunctionToCheck = Enums.Function.Agenda_Agenda_AgendaManager
                 Else
                     agendaFunctionToCheck = Enums.Function.ForbiddenWithoutCheck 'Forbidden

@@ -450,7 +450,7 @@ Namespace Model
             End Set
         End Property
 
-        Default Public ReadOnly Property FileName(ByVal pathType As PathType, ByVal version As String, ByVal license As License.License, _
+        Default Public ReadOnly Property FileName(ByVal pathType As PathType, Optional ByVal version As String = Nothing, Optional ByVal license As License.License = Nothing, _
                                                   Optional ByVal userTemplatePath As String = "", Optional ByVal documentExtension As String = "", _
                                                   Optional ByVal isLetterMergeSource As Boolean = False, Optional ByVal ignoreNamingTags As Boolean = False, _
                                                   Optional ByVal cutLength As Integer = 50) As String

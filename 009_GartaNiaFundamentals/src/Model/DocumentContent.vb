@@ -435,7 +435,7 @@ Namespace Model
         ''' Returns the Path the provider assigned. After a verified upload the source file is
         ''' deleted.
         ''' </summary>
-        Public Shared Function UploadContent(provider As Provider, sourcePath As String, showProgress As Action(Of String), hideProgress As Action, Optional progressStringFormat As String = "{0}") As String
+        Public Shared Function UploadContent(provider As Provider, sourcePath As String, Optional showProgress As Action(Of String) = Nothing, Optional hideProgress As Action = Nothing, Optional progressStringFormat As String = "{0}") As String
 
             Dim dc = DocumentContent.Create(provider)
             dc.Size = Global.GartaNia.Fundamentals.Functions.File.GetFileSize(sourcePath)

@@ -3556,7 +3556,7 @@ Namespace Model
                         If (targetFile IsNot Nothing) Then
 
                             targetFile.IdentityType = Enums.Identity.IdentityType.CPR
-                            targetFile.IdentityValue = Global.GartaNia.Fundamentals.Model.AddressBook.Contact.LoadCpr(provider, part.PartRecordId)
+                            targetFile.IdentityValue = Global.GartaNia.Fundamentals.Model.AddressBook.Contact.LoadCpr(provider, part.PartRecordId, True)
                             targetFile.Save(False, False, False)
 
                         End If

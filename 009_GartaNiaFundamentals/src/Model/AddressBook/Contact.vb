@@ -34,6 +34,8 @@ Namespace Model.AddressBook
             ContactPicker = 0
             AddressBook = 1
             EnchancedPartPicker = 2
+            ' Further members that callers use, numbered after the last value in order of first use.
+            All = 3
         End Enum
 
         Public Enum SearchStrongTableIdFilter

@@ -28,9 +28,17 @@ Namespace Model.AddressBook
         Public Property Email As String
         Public Property Createdby As String
         Public Property ProjectManager As String
-        Public Property Created As Date
-        Public Property LastEdited As Date
+        Public Property Created As Date?
+        Public Property LastEdited As Date?
         Public Property CellularPhone As String
+        ''' <summary>The note and title saved with the record; never Nothing.</summary>
+        Public Property Note As String = String.Empty
+        Public Property Title As String = String.Empty
+        ''' <summary>The dates as OLE Automation day counts, as the older import files hold them.</summary>
+        Public Property CreatedAsDouble As Double
+        Public Property LastEditedAsDouble As Double
+        ''' <summary>The keywords (taxonomy items) the record is linked to.</summary>
+        Public Property KeywordItems As New GartaNiaObjectList(Of Model.HierachyItems.Taxonomy.Item)
         Public Property RefAccountNumber As String
 
         Public Shared Function Create(ByVal provider As Provider) As TelleRaAddressBook

@@ -13,5 +13,12 @@ Namespace Model.AddressBook
                 _ZipCode = value
             End Set
         End Property
+
+        ''' <summary>The zip code itself (ZipCode), under the name the offline store reads.</summary>
+        Public ReadOnly Property Code As String
+            Get
+                Return _ZipCode
+            End Get
+        End Property
     End Class
 End Namespace

@@ -16,6 +16,16 @@ Public Enum AgendaMeetingStatus
 	MeetingEnded	=	4
 	MinutesLocked	=	5
 	MeetingCancelled = 6	'meetingCancalled depricated
+    ' Names callers use, as the stage of the meeting they stand for, so that the order
+    ' comparisons (>=, <) keep their sense: created/planned/draft, ready (agenda locked), held,
+    ' completed (ended) and closed (minutes locked).
+    Created = MeetingCreated
+    Plan = MeetingCreated
+    Draft = MeetingCreated
+    ReadyForApproval = AgendaLocked
+    ForcedInMeeting = MeetingStarted
+    Completed = MeetingEnded
+    Closed = MinutesLocked
 End Enum
 Public Enum AgendaMeetingAgendaType
 	NotDefined = -1

@@ -71,6 +71,8 @@ Namespace Model.Notification
             TaskAssignedTo
             TaskCompleted
             TaskCompletedByCreator
+            ' Further members that callers use, numbered after the last value in order of first use.
+            TaskCreated = 3
         End Enum
 
         ''' <summary>

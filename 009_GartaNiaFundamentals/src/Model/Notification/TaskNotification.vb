@@ -728,17 +728,17 @@ Namespace Model.Notification
           End If
 
           If xamlControl.FieldType = BaseFieldType.User Then
-            For Each control As PickerDefaultValue In DirectCast(xamlControl, UserPicker).DefaultValue
-              If control.Id <> PredefinedEntityId.NotDefined Then
+            For Each control As Model.Designer.XamlControl.PickerDefaultValue In DirectCast(xamlControl, UserPicker).DefaultValue
+              If control.Id <> Model.Designer.XamlControl.PickerDefaultValue.ValueType.NotSet Then
                 Dim part As UserPart = UserPart.Create(provider)
 
                 Select Case control.Id
                   ' Current user and current manager are resolved from provider.CurrentUser when
                   ' the task is built, not stored as placeholders.
-                  Case PredefinedEntityId.CurrentUser
+                  Case Model.Designer.XamlControl.PickerDefaultValue.ValueType.CurrentUser
                     part.PartRecordId = provider.CurrentUser.UserId
                     part.DisplayName = provider.CurrentUser.UserName
-                  Case PredefinedEntityId.CurrentManager
+                  Case Model.Designer.XamlControl.PickerDefaultValue.ValueType.CurrentUsersManager
                     part.PartRecordId = provider.CurrentUser.ManagerId
                     part.DisplayName = provider.CurrentUser.ManagerName
                   Case 0
@@ -765,8 +765,8 @@ Namespace Model.Notification
               End If
             Next
           ElseIf xamlControl.FieldType = BaseFieldType.Part Then
-            For Each control As PickerDefaultValue In DirectCast(xamlControl, PartPicker).DefaultValue
-              If control.Id <> PredefinedEntityId.NotDefined Then
+            For Each control As Model.Designer.XamlControl.PickerDefaultValue In DirectCast(xamlControl, PartPicker).DefaultValue
+              If control.Id <> Model.Designer.XamlControl.PickerDefaultValue.ValueType.NotSet Then
                 ' Only people and companies become parts, and defaults from any other table are
                 ' ignored. Unlike user defaults, an id of 0 is not filtered out here.
                 If control.TableId = TableId.People Then
@@ -797,8 +797,8 @@ Namespace Model.Notification
               End If
             Next
           ElseIf xamlControl.FieldType = BaseFieldType.Group Then
-            For Each groupPickerValue As PickerDefaultValue In DirectCast(xamlControl, GroupPicker).DefaultValue
-              If groupPickerValue.Id <> PredefinedEntityId.NotDefined Then
+            For Each groupPickerValue As Model.Designer.XamlControl.PickerDefaultValue In DirectCast(xamlControl, GroupPicker).DefaultValue
+              If groupPickerValue.Id <> Model.Designer.XamlControl.PickerDefaultValue.ValueType.NotSet Then
                 Dim part As GroupPart = GroupPart.Create(provider)
                 part.PartRecordId = groupPickerValue.Id
                 part.PartTableId = TableId.GroupTable

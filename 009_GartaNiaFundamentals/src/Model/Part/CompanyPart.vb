@@ -97,6 +97,16 @@ Namespace Model.Part
       End Set
     End Property
 
+    ''' <summary>The company of the part (Company(lazyLoad)), under the name the contact code uses.</summary>
+    Public Property [Object](Optional ByVal lazyLoad As Boolean = True) As Model.AddressBook.Contact
+      Get
+        Return Company(lazyLoad)
+      End Get
+      Set(ByVal value As Model.AddressBook.Contact)
+        Company(lazyLoad) = value
+      End Set
+    End Property
+
     Public Property Company(Optional ByVal lazyLoad As Boolean = True) As Model.AddressBook.Contact
       Get
         ' A Nothing result is not cached, so every later read with lazyLoad set queries again.

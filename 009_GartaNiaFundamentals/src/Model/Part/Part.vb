@@ -265,6 +265,9 @@ Namespace Model.Part
 
         Public Property FormFieldId As Integer
 
+        ''' <summary>The icon the user picked for the part instead of the default one (0 for none).</summary>
+        Public Property AlteredByUser As Integer
+
         Private _FieldName As String
         Public Property FieldName As String
             Get
@@ -1834,6 +1837,9 @@ Namespace Model.Part
             NoCopy = 1
             CopyButNotFromPickersAsk = 2
             CopyAll = 3
+            ' Further members that callers use, numbered after the last value in order of first use.
+            CopyAndAddMissing = 4
+            CopyAndReplace = 5
         End Enum
 
 #End Region

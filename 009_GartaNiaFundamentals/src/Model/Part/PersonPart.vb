@@ -174,6 +174,33 @@ Namespace Model.Part
     ''' On the database path a missing company becomes a new empty Company, so that path never
     ''' returns Nothing. The Person path returns whatever Person.PrimaryCompany holds.
     ''' </summary>
+    ''' <summary>The person of the part (Person(lazyLoad)), under the name the contact code uses.</summary>
+    Public Property [Object](Optional ByVal lazyLoad As Boolean = True) As Model.AddressBook.Person
+      Get
+        Return Person(lazyLoad)
+      End Get
+      Set(ByVal value As Model.AddressBook.Person)
+        Person(lazyLoad) = value
+      End Set
+    End Property
+
+    ''' <summary>The person's primary company (PrimaryCompany).</summary>
+    Public ReadOnly Property Company As Model.AddressBook.Company
+      Get
+        Return PrimaryCompany
+      End Get
+    End Property
+
+    ''' <summary>Sets the person's primary company.</summary>
+    Public Sub AssignCompany(ByVal company As Model.AddressBook.Company)
+      PrimaryCompany = company
+    End Sub
+
+    ''' <summary>Sets the person of the part without loading it.</summary>
+    Public Sub AssignPerson(ByVal person As Model.AddressBook.Person)
+      Me.Person(False) = person
+    End Sub
+
     Public Property PrimaryCompany As Model.AddressBook.Company
       Get
         If Me._PrimaryCompany Is Nothing Then

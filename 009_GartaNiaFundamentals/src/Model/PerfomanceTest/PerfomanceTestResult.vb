@@ -226,6 +226,12 @@ Namespace Model.PerfomanceTest
       Copy_HomeDirectoryClient = 13
       Copy_HomeDirectoryDocumentStore = 14
       Copy_DocumentStoreHomeDirectory = 15
+        ' Further members that callers use, numbered after the last value in order of first use.
+        AddressBookGetInstanceHintsPerContactForOneContactList = 16
+        AddressBookLoad = 17
+        AddressBookLoadListContacts = 18
+            ' Further members that callers use, numbered after the last value in order of first use.
+            Unknown = 19
     End Enum
 
     Public Enum TypeTestResult

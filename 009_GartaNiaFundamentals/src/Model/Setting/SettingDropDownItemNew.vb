@@ -323,5 +323,10 @@ Namespace Model.Setting
         DirEditing_AppDataLocal = 10360
         OutlookExtensionMainMessage_EML = 10361
         OutlookExtensionMainMessage_MSG = 10362
+        ' Further members that callers use, numbered after the last value in order of first use.
+        CPR_Validation = 10363
+        Sms_Validation = 10364
+        Sms_Validation_With_Full_Phonelink = 10365
+        Sms_Validation_With_LastFour_Phonelink = 10366
     End Enum
 End Namespace

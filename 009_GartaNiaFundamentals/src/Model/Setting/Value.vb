@@ -209,7 +209,7 @@ Namespace Model.Setting
         ''' The default value of setting, of the value class its type calls for. The flag asks for a
         ''' value even where the setting has no default text.
         ''' </summary>
-        Public Shared Function GetDefaultValue(ByVal provider As Provider, ByVal setting As SettingEnum, ByVal createIfNoDefault As Boolean) As Value
+        Public Shared Function GetDefaultValue(ByVal provider As Provider, ByVal setting As SettingEnum, Optional ByVal createIfNoDefault As Boolean = True) As Value
             Return Values.DefaultValue(provider, setting)
         End Function
 

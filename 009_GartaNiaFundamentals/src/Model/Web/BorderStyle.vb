@@ -11,5 +11,7 @@ Namespace Model.Web
 
         <LabelAttribute("@DNWE_Dotted")>
         Dotted = 3
+        ' Further members that callers use, numbered after the last value in order of first use.
+        None = 4
     End Enum
 End Namespace

@@ -280,6 +280,16 @@ Namespace Model.LicenseManager.Reporting
 			End Set
 		End Property
 
+		''' <summary>The report definition text kept in cpc, under the name the providers use.</summary>
+		Public Property Report() As String
+			Get
+				Return _Report
+			End Get
+			Set(ByVal value As String)
+				_Report = value
+			End Set
+		End Property
+
 		Public Property ReportByteArray As Byte()
 			Get
 				Return _ReportByteArray

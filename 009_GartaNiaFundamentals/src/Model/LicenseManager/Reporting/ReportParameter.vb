@@ -141,6 +141,8 @@ Namespace Model.LicenseManager.Reporting
     Public Property ParameterName As String
     ''' <summary>The value the parameter starts with; a data-source parameter keeps its expression here.</summary>
     Public Property DefaultValue As Object
+    ''' <summary>The id of the parameter whose value this one depends on (0 for none).</summary>
+    Public Property DependsOnParameterId As Integer
     Public Property ParameterControlId As String
     ''' <summary>
     ''' Holds the original node of the parameter

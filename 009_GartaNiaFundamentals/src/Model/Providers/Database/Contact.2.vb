@@ -461,7 +461,7 @@ Partial Public Class Contact
                 If loadAddresses Then
                     ' The value is discarded; this line only runs the Addresses getter on the
                     ' company.
-                    Dim addresses As List(Of Model.AddressBook.Address) = data.Addresses
+                    Dim addresses As List(Of Model.Users.Address) = data.Addresses
                 End If
 
             End If
@@ -701,7 +701,7 @@ Partial Public Class Contact
 
                         ' These values are discarded; the lines only run the getters for
                         ' addresses, e-mail addresses, phones and parts on each person.
-                        Dim addresses As List(Of Model.AddressBook.Address) = newObject.Addresses
+                        Dim addresses As List(Of Model.Users.Address) = newObject.Addresses
                         Dim emailAddresses As List(Of Model.Users.EmailAddress) = newObject.EmailAddresses
                         Dim phones As List(Of Model.Users.Phone) = newObject.Phones
                         Dim parts As List(Of Model.Part.Part) = newObject.PartList

@@ -414,7 +414,7 @@ Namespace Model.Providers.Database
 
     End Function
 
-    Private Function DigitalPostShipment_LoadBySearchQuery_DR(ByVal searchQuery As SearchQuery) As SqlDataReader
+    Private Function DigitalPostShipment_LoadBySearchQuery_DR(ByVal searchQuery As GartaNia.Fundamentals.Model.DigitalPost.SearchQuery) As SqlDataReader
 
       Dim cn As New SqlConnection(DatabaseProvider.ConnectionString)
       Dim cmd As New SqlCommand("DigitalPostShipment_LoadBySearchQuery", cn)

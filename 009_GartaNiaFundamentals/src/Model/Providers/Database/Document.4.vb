@@ -107,11 +107,11 @@ Partial Public Class Document
             .ParentType = CType(dr.NodeType, NodeType)
             .FileId = CType(dr.FileId, Integer)
             .Title = CType(dr.Title, String)
-            .Guid = If(String.IsNullOrEmpty(dr.GUID), Guid.Empty, New Guid(dr.GUID))
+            .Guid = CType(dr.GUID, String)
             .CheckOutPath = CType(dr.CheckOutPath, String)
             .CheckOutToId = CType(dr.CheckOutTo, Integer)
             .DocumentStoreId = CType(dr.DocumentStoreId, Integer)
-            .Deleted = CType(dr.Deleted, Nullable(Of DateTime))
+            .Deleted = dr.Deleted
             .Name = CType(dr.Name, String)
             .Extension = CType(dr.Extension, String)
             .DocumentTypeId = CType(dr.DocumentTypeId, Integer)
@@ -220,11 +220,11 @@ Partial Public Class Document
             .FileId = CType(dr.FileId, Integer)
             .Title = CType(dr.Title, String)
             .DocumentTypeId = CType(dr.DocumentTypeId, Integer)
-            .Guid = If(String.IsNullOrEmpty(dr.GUID), Guid.Empty, New Guid(dr.GUID))
+            .Guid = CType(dr.GUID, String)
             .CheckOutPath = CType(dr.CheckOutPath, String)
             .CheckOutToId = CType(dr.CheckOutTo, Integer)
             .DocumentStoreId = CType(dr.DocumentStoreId, Integer)
-            .Deleted = CType(dr.Deleted, Nullable(Of DateTime))
+            .Deleted = dr.Deleted
             .Name = CType(dr.Name, String)
             .Extension = CType(dr.Extension, String)
             .CustomData = CType(dr.CustomData, String)
@@ -329,14 +329,14 @@ Partial Public Class Document
             .ParentId = CType(dr.RefNodeId, Integer)
             .ParentType = CType(dr.NodeType, NodeType)
             .FileId = CType(dr.FileId, Integer)
-            .FileStatus = CType(dr.FileStatus, FileStatus)
+            .FileStatus = CType(dr.FileStatus, Integer)
             .Title = CType(dr.Title, String)
             .DocumentTypeId = dr.DocumentTypeId
-            .Guid = If(String.IsNullOrEmpty(dr.GUID), Guid.Empty, New Guid(dr.GUID))
+            .Guid = CType(dr.GUID, String)
             .CheckOutPath = CType(dr.CheckOutPath, String)
             .CheckOutToId = CType(dr.CheckOutTo, Integer)
             .DocumentStoreId = CType(dr.DocumentStoreId, Integer)
-            .Deleted = CType(dr.Deleted, Nullable(Of DateTime))
+            .Deleted = dr.Deleted
             .Name = CType(dr.Name, String)
             .Extension = CType(dr.Extension, String)
             .CustomData = dr.CustomData
@@ -440,11 +440,11 @@ Partial Public Class Document
             .FileId = CType(dr.FileId, Integer)
             .Title = CType(dr.Title, String)
             .DocumentTypeId = CType(dr.DocumentTypeId, Integer)
-            .Guid = If(String.IsNullOrEmpty(dr.GUID), Guid.Empty, New Guid(dr.GUID))
+            .Guid = CType(dr.GUID, String)
             .CheckOutPath = CType(dr.CheckOutPath, String)
             .CheckOutToId = CType(dr.CheckOutTo, Integer)
             .DocumentStoreId = CType(dr.DocumentStoreId, Integer)
-            .Deleted = CType(dr.Deleted, Nullable(Of DateTime))
+            .Deleted = dr.Deleted
             .Name = CType(dr.Name, String)
             .Extension = CType(dr.Extension, String)
             .CustomData = dr.CustomData
@@ -464,7 +464,7 @@ Partial Public Class Document
             .PublishedBy = CType(dr.PublishedBy, Integer)
             .PublishedBy_Name = CType(dr.PublishedBy_Name, String)
 
-            .Status = CType(dr.Status, DocumentStatus)
+            .Status = CType(dr.Status, Integer)
 
             .DeletedDate = CType(dr.DeletedDate, Nullable(Of DateTime))
             .DeletedById = CType(dr.DeletedBy, Integer)
@@ -494,7 +494,7 @@ Partial Public Class Document
             .PermissionsDisconnected = CType(dr.PermissionsDisconnected, Boolean)
             .TemplateVersion = CType(dr.TemplateVersion, String)
             .Confidential = CType(dr.Confidential, Boolean)
-            .IdentityType = CType(dr.IdentityType, DocumentIdentityType)
+            .IdentityType = CType(dr.IdentityType, Integer)
             .IdentityValue = CType(dr.IdentityValue, String)
             .IsDailyMail = CType(dr.IsDailyMail, Boolean)
             .IdentityContactId = CType(dr.IdentityContactId, Nullable(Of Integer))

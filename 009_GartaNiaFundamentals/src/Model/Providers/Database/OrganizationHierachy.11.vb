@@ -104,7 +104,7 @@ Namespace Model.Providers.Database
                 ' is returned as the first element of the list.
                 Dim hoveredNode As HierarchyItem = New Organization.Document(Provider)
                 hoveredNode.DisplayName = interval.ToString()
-                Dim fieldExtractionCache As Database.FieldExtractorCache = Nothing
+                Dim fieldExtractionCache As GartaNia.Fundamentals.Model.FieldExtractorCache = Nothing
 
                 Dim sortingDateTime As DateTime = DateTime.Now
 

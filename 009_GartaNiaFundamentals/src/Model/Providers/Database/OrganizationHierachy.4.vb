@@ -28,7 +28,7 @@ Namespace Model.Providers.Database
             ' chooses which kind of agenda documents are read.
             agendaItemType = Functions.Agenda.GetAgendaItemTypeByNodeType(nodetype)
 
-            Dim extractorCache As New Providers.FieldExtractorCache(DatabaseProvider)
+            Dim extractorCache As New GartaNia.Fundamentals.Model.FieldExtractorCache(DatabaseProvider)
 
             Dim dr As OrganizationHierachy_LoadAgendaItemsByMeeting = Nothing
             Try
@@ -185,7 +185,7 @@ Namespace Model.Providers.Database
             Dim hierarchyItems As New GartaNiaObjectList(Of Model.HierachyItems.HierarchyItem)
             Dim sortingColumn As Model.Explorers.ExplorerColumnDescriptor = Me.GetSortingColumn(sortingColumns)
 
-            Dim extractorCache As New Providers.FieldExtractorCache(DatabaseProvider)
+            Dim extractorCache As New GartaNia.Fundamentals.Model.FieldExtractorCache(DatabaseProvider)
 
             ' When custom columns are shown, parts for all shortcut documents are loaded in one
             ' batch. Only multi-line text, HTML and dictionary-row fields are included, so the

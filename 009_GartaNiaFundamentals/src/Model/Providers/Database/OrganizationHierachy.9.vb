@@ -417,7 +417,7 @@ Namespace Model.Providers.Database
                     If Not document Is Nothing Then
                         ' Only these four document types report a file size. All other document
                         ' types give an empty string.
-                        If (document.DocumentType <> DocumentType.InAndOutgoingDocument AndAlso document.DocumentType <> DocumentType.OtherDocument AndAlso document.DocumentType <> Global.GartaNia.Fundamentals.Model.Designer.Activity.DocumentType.WorkingDocument AndAlso document.DocumentType <> DocumentType.MailComposeDocument) Then
+                        If (document.DocumentType <> DocumentType.InAndOutgoingDocument AndAlso document.DocumentType <> DocumentType.OtherDocument AndAlso document.DocumentType <> DocumentType.WorkingDocument AndAlso document.DocumentType <> DocumentType.MailComposeDocument) Then
                             'Return Object is not ment to return filesize
                             Return String.Empty
                         Else

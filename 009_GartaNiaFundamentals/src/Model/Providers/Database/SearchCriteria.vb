@@ -129,7 +129,7 @@ Namespace Model.Providers.Database
                 .SearchCriteriaType = dr.SearchCriteriaType
 
                 'Check if the preferences are a SearchUserPreferences or AddressBookSearchUserPreferences
-                Dim preferences As UserPreferences
+                Dim preferences As GartaNia.Fundamentals.Model.Preferences.UserPreferences
                 preferences = Provider.UserPreferences.FromXmlString(dr.SearchPreference)
                 ' Nothing, or any preferences type other than the two below, leaves both
                 ' preference properties unassigned.
@@ -290,7 +290,7 @@ Namespace Model.Providers.Database
                 If searchNodes IsNot Nothing AndAlso searchNodes.Count = 1 Then
                     searchNode = TryCast(searchNodes(0), XmlElement)
                 End If
-                Dim result As UserPreferences
+                Dim result As GartaNia.Fundamentals.Model.Preferences.UserPreferences
                 If searchNode IsNot Nothing Then
                     result = Global.GartaNia.Fundamentals.Model.Preferences.UserPreferences.FromXml(DatabaseProvider, searchNode)
                 End If
@@ -662,7 +662,7 @@ Namespace Model.Providers.Database
                 ' is kept as it is, not rejected.
                 .SearchCriteriaType = CType(dr.SearchCriteriaType, SearchCriteriaType)
                 .DefaultSearchTemplate = dr.DefaultSearchTemplate
-                Dim preferences As UserPreferences
+                Dim preferences As GartaNia.Fundamentals.Model.Preferences.UserPreferences
                 ' Unlike the LoadAll overload, there is no split by type here. Any preferences the
                 ' XML yields go to SearchPreference, and Nothing leaves it unassigned.
                 preferences = Provider.UserPreferences.FromXmlString(dr.SearchPreference)

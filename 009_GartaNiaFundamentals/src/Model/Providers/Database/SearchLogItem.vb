@@ -53,7 +53,7 @@ Namespace Model.Providers.Database
     ''' Opens the connection and hands it to the reader. The caller must close the reader, which
     ''' then closes the connection.
     ''' </summary>
-    Private Function SearchLogItemLoadLog_DR(ByVal searchQuery As SearchQuery) As Microsoft.Data.SqlClient.SqlDataReader
+    Private Function SearchLogItemLoadLog_DR(ByVal searchQuery As GartaNia.Fundamentals.Model.Log.SearchQuery) As Microsoft.Data.SqlClient.SqlDataReader
       Dim conn As New Microsoft.Data.SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
       Dim cmd As Microsoft.Data.SqlClient.SqlCommand = New Microsoft.Data.SqlClient.SqlCommand("SearchLogItem_LoadLog", conn)
       cmd.Parameters.Add("@recordId", SqlDbType.Int).Value = searchQuery.RecordId

@@ -280,7 +280,7 @@ Namespace Model.Providers.Database
                 If String.IsNullOrEmpty(valueAppVersion) Then
                     Return False
                 End If
-                Dim versionStored As New GartaNia.Fundamentals.Model.LicenseManager.Reporting.Version(valueAppVersion)
+                Dim versionStored As New System.Version(valueAppVersion)
                 If versionStored.Major <= 4 Then
                     If versionStored.Major <> 4 OrElse versionStored.Minor < 4 Then
                         Return False

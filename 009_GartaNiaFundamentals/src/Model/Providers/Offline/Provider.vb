@@ -167,7 +167,7 @@ Public NotInheritable Class Provider
 		Dim allObjects = GetAllObjects(GetType(Model.Users.User))
 		Dim allUsers = New GartaNiaObjectList(Of Model.Users.User)
 		If allObjects IsNot Nothing Then
-			For Each item In allObjects
+			For Each item As Object In allObjects
 				Dim user = TryCast(item, Model.Users.User)
 				If user IsNot Nothing Then
 					allUsers.Add(user)

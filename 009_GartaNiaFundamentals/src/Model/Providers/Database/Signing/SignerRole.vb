@@ -123,7 +123,7 @@ Namespace Model.Providers.Database.Signing
 			' field. 10 roles loaded through LoadAll can mean up to 20 extra loads. A zero id
 			' leaves RoleType unset.
 			If objectData.RoleTypeId > 0 Then
-				objectData.RoleType = Global.GartaNia.Fundamentals.Model.Signing.SignerRoleType.LoadById(DatabaseProvider, objectData.RoleTypeId)
+				objectData.RoleType(False) = Global.GartaNia.Fundamentals.Model.Signing.SignerRoleType.LoadById(DatabaseProvider, objectData.RoleTypeId)
 			End If
 			objectData.RoleName = dr.RoleName
 			' CType to an enum does not check the value, so an integer with no matching member is
@@ -135,7 +135,7 @@ Namespace Model.Providers.Database.Signing
 
 			objectData.LinkedPickerId = dr.LinkedPicker
 			If objectData.LinkedPickerId > 0 Then
-				objectData.LinkedPicker = Global.GartaNia.Fundamentals.Model.MetaForms.Field.LoadByFieldId(DatabaseProvider, objectData.LinkedPickerId)
+				objectData.LinkedPicker(False) = Global.GartaNia.Fundamentals.Model.MetaForms.Field.LoadByFieldId(DatabaseProvider, objectData.LinkedPickerId)
 			End If
 			' The SignerRole column fills cpi, matching how Save sends cpi as @SignerRole.
 			objectData.cpi = CType(dr.SignerRole, SigningEnums.SignerRole)

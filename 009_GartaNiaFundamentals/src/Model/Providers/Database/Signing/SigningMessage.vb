@@ -82,7 +82,7 @@ Namespace Model.Providers.Database.Signing
             objectData.MessageId = dr.MessageId
             ' CType to an enum does not check the value. A stored type code with no matching
             ' MessageType member is kept as is instead of raising an error.
-            objectData.MessageTypeId = CType(dr.MessageType, GartaNia.Fundamentals.Enums.MessageType)
+            objectData.MessageTypeId = CType(dr.MessageType, GartaNia.Fundamentals.Model.Signing.MessageType)
             objectData.Title = dr.Title
             objectData.Subject = dr.Subject
             objectData.Disabled = dr.Disabled
@@ -130,7 +130,7 @@ Namespace Model.Providers.Database.Signing
         ''' </summary>
         Private Sub FillProperties(ByVal objectData As Model.Signing.SigningMessage, ByVal dr As SigningMessageLoadById)
             objectData.MessageId = dr.MessageId
-            objectData.MessageTypeId = CType(dr.MessageType, GartaNia.Fundamentals.Enums.MessageType)
+            objectData.MessageTypeId = CType(dr.MessageType, GartaNia.Fundamentals.Model.Signing.MessageType)
             objectData.Title = dr.Title
             objectData.Subject = dr.Subject
             objectData.Disabled = dr.Disabled

@@ -22,7 +22,7 @@ Namespace Model.Providers.Offline.Log
             Dim modificationLog As Model.Log.ModificationLog
             ' When several providers share a node type, the first one listed is kept and the rest
             ' are skipped.
-            For Each provider In Model.Provider.GetCacheProvidersWhereOfflineExists
+            For Each provider As Providers.ProviderBaseClass In Model.Provider.GetCacheProvidersWhereOfflineExists
                 If Not result.ContainsKey(provider.NodeType) Then
                     modificationLog = New Model.Log.ModificationLog(Me.OfflineProvider)
                     modificationLog.NodeType = provider.NodeType
