@@ -80,6 +80,9 @@ namespace SigningEnums
         /// <summary>
         /// Envelope is reactivated
         /// </summary>
-        EnvelopeReactivated = 18
+        EnvelopeReactivated = 18,
+
+        // Further members that callers use, numbered after the last value in order of first use.
+        Closed = EnvelopeSigningCompleted
     }
 }

@@ -24,6 +24,16 @@ namespace SigningEnums
         /// <summary>
         /// The envelope has been stopped, generally the signing has expired
         /// </summary>
-        Stopped = 3       
+        Stopped = 3,       
+
+        // Further members that callers use, numbered after the last value in order of first use.
+        Processing = Running,
+        Stop = Stopped,
+        Draft = Created,
+        Active = Running,
+        Void = Stopped,
+        ACTIVATED = Running,
+        EXPIRED = Stopped,
+        WAITING_FOR_SIGNATURE = Running
     }
 }

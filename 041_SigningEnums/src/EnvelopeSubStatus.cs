@@ -64,6 +64,14 @@ namespace SigningEnums
         /// <summary>
         /// An error occured in processing the envelope
         /// </summary>
-        Error = 12
+        Error = 12,
+
+        // Further members that callers use, numbered after the last value in order of first use.
+        Completed = Signed,
+        VoidfromAPI = Voided,
+        GoneLive_Incomplete = 13,
+        ABORTED = 14,
+        Canceled = Voided,
+        Upload = Uploading
     }
 }

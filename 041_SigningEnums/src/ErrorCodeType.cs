@@ -638,5 +638,40 @@ namespace SigningEnums
 
 
         #endregion
+
+        // Further members that callers use, numbered after the last value in order of first use.
+        [Description("EXCEPTION: Signing API web request")]
+        APIErrorWebException = 1303,
+        [Description("OFFLINE: The remote name could not be resolved")]
+        [Label("@ErrorCodeType_RemoteNameNotResolved")]
+        OfflineMode = 1304,
+        [Description("FORBIDDEN: Signing API account")]
+        ApiAccountForbidden = 1305,
+        [Description("Unauthorized")]
+        [Label("@ErrorCodeType_UnathorizedRequest")]
+        APIUnauthorized = Unauthorized,
+        [Description("Signing server is not available")]
+        SigningServerIsNotAvailable = 1306,
+        [Description("BAD REQUEST: EnvelopeEntity has wrong status for void")]
+        [Label("@ErrorCodeType_CannotVoidEnvelope")]
+        WrongStatusEntityForVoid = EnvelopeEntityVoidWrongStatus,
+        [Description("EXCEPTION: Void Envelope: EnvelopeEntity is null")]
+        [Label("@ErrorCodeType_CannotVoidEnvelope")]
+        VoidToResponseIsNull = 1236,
+        [Description("EXCEPTION: Void Envelope: envelope not found on the signing server")]
+        [Label("@ErrorCodeType_CannotVoidEnvelope")]
+        VoidToAccountIsNull = 1237,
+        [Description("EXCEPTION: Void Envelope: removed envelope entity is null")]
+        [Label("@ErrorCodeType_CannotVoidEnvelope")]
+        VoidToRemoveEntityIsNull = 1238,
+        [Description("EXCEPTION: Void Envelope: server envelope entity is null")]
+        [Label("@ErrorCodeType_CannotVoidEnvelope")]
+        VoidToAjureEntityIsNull = 1239,
+        [Description("EXCEPTION: Void Envelope")]
+        [Label("@ErrorCodeType_CannotVoidEnvelope")]
+        VoidEnvelopeException = 1240,
+        [Description("BAD REQUEST: Server envelope has wrong status for void")]
+        [Label("@ErrorCodeType_CannotVoidEnvelope")]
+        WrongStatusAjureEntityForVoid = EnvelopeVoidWrongStatus
     }
 }

@@ -12,6 +12,17 @@ namespace SigningEnums
         SignatureWithDateAndLine = 5,
         SignatureWithDateAndLineAndUserName = 6,
         TextBox = 7,
-        CurrentDate = 8
+        CurrentDate = 8,
+
+        // Further members that callers use, numbered after the last value in order of first use.
+        AddingNoteSignature = 9,
+        CompleteNoteSignature = 10,
+        ApprovalSignature = 11,
+        FloatingTabSignature = 12,
+        LineSignatureWithDate = SignatureWithDateAndLine,
+        LineSignatureWithDateAndUserMame = SignatureWithDateAndLineAndUserName,
+        InitialsSignature = Initials,
+        LineSignature = SignatureWithLine,
+        DateSignature = CurrentDate
     }
 }

@@ -17,6 +17,13 @@ namespace SigningEnums
         Rejected,
         Voided,
         AssignedToAnother,
-        EmailIsRejected
+        EmailIsRejected,
+
+        // Further members that callers use, numbered after the last value in order of first use.
+        Pending = EmailQueued,
+        Declined = Rejected,
+        Completed = Signed,
+        InProgress = Signing,
+        WrongEmailAddress = EmailIsRejected
     }
 }

@@ -8,5 +8,8 @@ namespace SigningEnums
         Unknown = -1,
         Serial = 0,
         Parralel = 1,
+
+        // Further members that callers use, numbered after the last value in order of first use.
+        Parallel = Parralel
     }
 }

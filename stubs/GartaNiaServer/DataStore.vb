@@ -72,7 +72,7 @@ Public Class DataStore
     End Function
 
     ''' <summary>
-    ''' The user whose account (and domain, where one is given) matches and whose password hashes
+    ''' The user whose account (and domain, where both name one) matches and whose password hashes
     ''' to the stored hash; Nothing otherwise. An account without a stored hash has no password
     ''' and cannot sign in with one.
     ''' </summary>
@@ -80,7 +80,9 @@ Public Class DataStore
         For Each accountElement As XElement In Accounts
             Dim user As XElement = accountElement.Element("User")
             If user Is Nothing OrElse Not String.Equals(CStr(user.Attribute("account")), account, StringComparison.OrdinalIgnoreCase) Then Continue For
-            If Not String.IsNullOrEmpty(domain) AndAlso Not String.Equals(If(CStr(user.Attribute("domain")), ""), domain, StringComparison.OrdinalIgnoreCase) Then Continue For
+            ' A user kept without a domain signs in from any domain.
+            Dim userDomain As String = If(CStr(user.Attribute("domain")), "")
+            If Not String.IsNullOrEmpty(domain) AndAlso userDomain <> "" AndAlso Not String.Equals(userDomain, domain, StringComparison.OrdinalIgnoreCase) Then Continue For
             Dim salt As String = CStr(accountElement.Attribute("salt"))
             Dim hash As String = CStr(accountElement.Attribute("hash"))
             If String.IsNullOrEmpty(salt) OrElse String.IsNullOrEmpty(hash) Then Return Nothing

@@ -83,5 +83,13 @@ Namespace Enums
         AdministrativeRole = Administrative
         TemplateRole = Template
         AccountRole = Account
+        ' The permission kinds a permission log entry records (PermissionLogEntry.IsRealRoleType),
+        ' numbered on after the last value.
+        NoSecurity = 55
+        Deny = 56
+        Inherited = 57
+        Mixed = 58
+        Custom = 59
+        Owner = 60
     End Enum
 End Namespace

@@ -345,8 +345,8 @@ Public Class CustomData
     ''' Returns the first field whose name matches without regard to case, or Nothing when none
     ''' does.
     ''' </summary>
-    Private Shared Function GetObjectItem(provider As Provider, resultObjectList As GartaNiaObjectList(Of Field), objectName As String) As Field
-        For Each item As Field In resultObjectList
+    Private Shared Function GetObjectItem(provider As Provider, resultObjectList As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field), objectName As String) As GartaNia.Fundamentals.Model.MetaForms.Field
+        For Each item As GartaNia.Fundamentals.Model.MetaForms.Field In resultObjectList
             If item.Name.ToLower = objectName.ToLower Then
                 Return item
             End If

@@ -53,6 +53,18 @@ Namespace Functions
             Return newSearchString
         End Function
         ''' <summary>
+        ''' Quotes the words that full-text search reads as operators (and, or, not, near), so
+        ''' that they are searched for as words.
+        ''' </summary>
+        Public Shared Function FixSearchString(ByVal searchString As String) As String
+            If String.IsNullOrEmpty(searchString) Then Return searchString
+            Dim words = searchString.Split(" "c)
+            For i = 0 To words.Length - 1
+                If {"AND", "OR", "NOT", "NEAR"}.Contains(words(i).TrimEnd("*"c).ToUpperInvariant()) Then words(i) = """" & words(i) & """"
+            Next
+            Return System.String.Join(" ", words)
+        End Function
+        ''' <summary>
         ''' Removes one trailing NUL character (code 0), not the digit "0". Nothing returns "".
         ''' </summary>
         Public Shared Function RemoveTrailingZero(ByVal input As String) As String

@@ -9,8 +9,6 @@ Namespace Global.GartaNia.StringHelperFunctions
     ''' </summary>
     Public Module [String]
 
-        Private ReadOnly FullTextOperators As String() = {"AND", "OR", "NOT", "NEAR"}
-
         <Extension>
         Public Function RemoveIllegalXMLChars(ByVal inputString As String) As String
             Return GartaNia.Fundamentals.Functions.String.RemoveIllegalXMLChars(inputString)
@@ -62,18 +60,9 @@ Namespace Global.GartaNia.StringHelperFunctions
             Return GartaNia.Fundamentals.Functions.String.FixString(fileName, String.Empty) = fileName
         End Function
 
-        ''' <summary>
-        ''' Quotes the words that full-text search reads as operators (and, or, not, near), so
-        ''' that they are searched for as words.
-        ''' </summary>
         <Extension>
         Public Function FixSearchString(ByVal searchString As String) As String
-            If String.IsNullOrEmpty(searchString) Then Return searchString
-            Dim words = searchString.Split(" "c)
-            For i = 0 To words.Length - 1
-                If FullTextOperators.Contains(words(i).TrimEnd("*"c).ToUpperInvariant()) Then words(i) = """" & words(i) & """"
-            Next
-            Return System.String.Join(" ", words)
+            Return GartaNia.Fundamentals.Functions.String.FixSearchString(searchString)
         End Function
 
         Public Function IsGuid(ByVal value As String) As Boolean

@@ -79,7 +79,7 @@ Namespace Model
                                 ' Identity is inherited from the parent case only when the control
                                 ' asks for it, the document has no identity yet and the control
                                 ' does not fix the identity type.
-                                If CType(x, IdentityControl).CopyFromParent AndAlso document.IdentityType = Fundamentals.Enums.IdentityType.Unknown AndAlso CType(x, IdentityControl).FixTo = DocumentIdentityType.Undefined Then
+                                If CType(x, IdentityControl).CopyFromParent AndAlso document.IdentityType = Fundamentals.Enums.IdentityType.Unknown AndAlso CType(x, IdentityControl).FixTo = Enums.Identity.IdentityType.Unknown Then
 
                                     Dim parentFile = document.File(True, False, False, False)
                                     If parentFile IsNot Nothing Then
@@ -309,7 +309,7 @@ Namespace Model
                                 newPersonPart.FormFieldId = CType(x, PartPicker).Field.FieldId
                                 newPersonPart.FieldName = CType(x, PartPicker).Field.Name
                                 newPersonPart.FieldLabel = CType(x, PartPicker).Field.Label
-                                newPersonPart(True) = t.IconId
+                                newPersonPart.IconId(True) = t.IconId
                                 AddPartToParts(newPersonPart, document.PartList)
                             ElseIf t.TableId = TableId.CompanyTable Then
                                 Dim newCompanyPart As CompanyPart = CompanyPart.Create(provider)
@@ -321,7 +321,7 @@ Namespace Model
                                 newCompanyPart.FormFieldId = CType(x, PartPicker).Field.FieldId
                                 newCompanyPart.FieldName = CType(x, PartPicker).Field.Name
                                 newCompanyPart.FieldLabel = CType(x, PartPicker).Field.Label
-                                newCompanyPart(True) = t.IconId
+                                newCompanyPart.IconId(True) = t.IconId
                                 AddPartToParts(newCompanyPart, document.PartList)
                             ElseIf t.TableId = TableId.File_And_Document_Identities AndAlso document.File(True, False, False, False) IsNot Nothing AndAlso document.File(True, False, False, False).PartList IsNot Nothing Then
                                 ' Only person and company parts of the parent case are copied.

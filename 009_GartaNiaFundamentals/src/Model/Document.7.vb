@@ -144,7 +144,7 @@ Partial Public Class Document
         If Provider Is Nothing Then
             Throw New ArgumentNullException("provider")
         End If
-        Provider.Document.CheckOut(Id, Provider.UserId, CheckOutPath)
+        Provider.Document.CheckOut(Id, Provider.UserId, CheckOutPath, Globalization.CultureInfo.CurrentUICulture.Name, String.Empty, Provider.CurrentUser.RealHomeDirectory)
     End Sub
 
     Public Sub SaveCheckOutInfo()

@@ -55,6 +55,20 @@ Public Class DocumentFlow
         End Get
     End Property
 
+    ''' <summary>
+    ''' The document the flow runs on, as the provider hands it over while loading; with
+    ''' loadIfNotLoaded a missing one is loaded as Document loads it.
+    ''' </summary>
+    Public Property DocumentAttachment(ByVal loadIfNotLoaded As Boolean) As Model.Document
+        Get
+            If loadIfNotLoaded Then Return Document
+            Return _Document
+        End Get
+        Set(value As Model.Document)
+            _Document = value
+        End Set
+    End Property
+
     Private _DocumentFlowType As Model.DocumentFlowType
     Public ReadOnly Property DocumentFlowType As Model.DocumentFlowType
         Get

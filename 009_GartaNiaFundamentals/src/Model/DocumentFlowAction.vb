@@ -277,7 +277,7 @@ Public Class DocumentFlowAction
                                         documentFlowId As Integer,
                                         responseText As String,
                                         responseIcon As Byte(),
-                                        responseInterpretation As DocumentFlowResponseType,
+                                        responseInterpretation As Enums.DocumentFlowResponseType,
                                         comment As String,
                                         signMethod As DocumentFlowSignMethod) As Boolean
         Return provider.DocumentFlowAction.SaveResponse(documentFlowId, responseText, responseIcon, responseInterpretation, comment, signMethod)

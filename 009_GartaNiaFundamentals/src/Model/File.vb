@@ -14,7 +14,7 @@ Namespace Model
     ''' provider. Reading them on an object rebuilt from XML can therefore still reach the data
     ''' store. Shared members check the provider argument and forward to Provider.File.
     ''' </summary>
-    Public Class File
+    Partial Public Class File
         Inherits GartaNiaObject
         Implements GartaNia.Fundamentals.Interfaces.Designer.ICustomData, Interfaces.Designer.IEditableObject, Interfaces.IObjectWithParts, GartaNia.Fundamentals.Interfaces.IObjectWithPermissions, Interfaces.IObjectWithOffline, Interfaces.IAddigionalLogArgumentsSupport, GartaNia.Fundamentals.Interfaces.IObjectWithConversations
 
@@ -2090,9 +2090,8 @@ Namespace Model
         ''' <returns></returns>
         ''' <remarks></remarks>
         Public Overloads Function Delete() As Boolean
-            ' Uses the provider's default log action, unlike the shared Delete, which takes it as
-            ' an argument.
-            Return Provider.File.Delete(Id)
+            ' Logs the plain Delete action, the shared Delete's default.
+            Return Provider.File.Delete(Id, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.Delete)
         End Function
 
         ''' <summary>

@@ -26,6 +26,9 @@ Namespace Model
             Email
             AgendaItem
             Media
+            ' Names callers use: Generic is the regular folder, Undefined no type at all.
+            Generic = Regular
+            Undefined = -1
         End Enum
 
         Public Shared UploadedDocumentsSystemFolderName As String = "Uploaded documents"

@@ -586,7 +586,7 @@ Namespace Model
 					' Colons are not allowed in Windows file names, so this time string goes
 					' through FixFileName.
 					fileName = DateTime.Now.ToString("HH:mm:ss.f")
-					fileName = GartaNia.Fundamentals.Functions.String.FixFileName(fileName, True)
+					fileName = FixFileName(fileName, True)
 					If Not String.IsNullOrEmpty(extension) Then fileName = fileName + extension
 				Else
 					hasFileName = True
@@ -600,7 +600,7 @@ Namespace Model
 					End If
 				End If
 
-				fileName = GartaNia.Fundamentals.Functions.String.FixFileName(fileName, True)
+				fileName = FixFileName(fileName, True)
 
 				Try
 					Dim fullImagePath As String = IO.Path.Combine(tempFolder, fileName)

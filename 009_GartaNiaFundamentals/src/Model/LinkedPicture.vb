@@ -410,7 +410,7 @@ Namespace Model
         Next
 
         If System.IO.File.Exists(OfflineXmlFilePath) Then
-          File.Delete(OfflineXmlFilePath)
+          System.IO.File.Delete(OfflineXmlFilePath)
         End If
       End If
     End Sub

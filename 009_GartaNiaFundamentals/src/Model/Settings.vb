@@ -1753,7 +1753,7 @@ Namespace Model
 
         Public ReadOnly Property CurrentLanguage() As Languages
             Get
-                Return CType(Setting.Value.GetValueNew(Provider, SettingEnum.LicenseService_CurrentLanguage), GartaNiaObjectListValue(Of LicenseLanguage))(TypeSetting.AdminSetting)
+                Return CType(Setting.Value.GetValueNew(Provider, SettingEnum.LicenseService_CurrentLanguage), GartaNiaObjectListValue(Of Model.LicenseManager.LicenseLanguage))(TypeSetting.AdminSetting)
             End Get
         End Property
 

@@ -209,7 +209,7 @@ Namespace Model
                 Case NodeType.RegularFolder
                     vn = GetFileAllowedByView(provider, nodeId, view)
                 Case NodeType.File
-                    Dim ff As File = File.LoadById(provider, DirectCast(node, FileFolder).FileId, False, False, True, True, False, False)
+                    Dim ff As File = File.LoadById(provider, DirectCast(node, Nodes.FileFolder).FileId, False, False, True, True, False, False)
                     If (Not ff Is Nothing AndAlso Not GetFileAllowedByView(provider, ff.Id, view) Is Nothing) Then
                         vn = node
                     End If

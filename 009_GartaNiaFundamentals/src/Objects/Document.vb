@@ -487,7 +487,7 @@ Namespace Objects
       Get
         ' Extension is lowercased first, so ".DOCX" and ".docx" give the same image; a Nothing
         ' extension throws here.
-        Return Model.Document.GetImage(Extension.ToLower)
+        Return Model.DocumentExtension.GetImage(Extension.ToLower, False, False, False)
       End Get
     End Property
 

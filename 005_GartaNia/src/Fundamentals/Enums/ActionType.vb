@@ -41,5 +41,8 @@ Namespace Fundamentals.Enums
         Everybody = 31
         UpdateDocumentMinorVersion = 32
         UpdateDocumentMajorVersion = 33
+        Draft = 34
+        MinorCheckOut = 35
+        MajorCheckOut = 36
     End Enum
 End Namespace

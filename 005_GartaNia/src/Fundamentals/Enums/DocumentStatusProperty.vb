@@ -19,5 +19,7 @@ Namespace Fundamentals.Enums
         StatusOnlyOnDraft = 14
         StatusOnlyOnPublished = 15
         DocumentReadonly = 16
+        Default_FOR_DRAFT = SetWhenDraftCreated
+        Default_FOR_PUBLISH = SetWhenPublishedCreated
     End Enum
 End Namespace

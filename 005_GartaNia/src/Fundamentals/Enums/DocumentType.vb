@@ -52,5 +52,20 @@ Namespace Fundamentals.Enums
         Handwritten = 43
         None = 44
         Draft = 45
+        Office = 46
+        DocumentTemplate = 47
+        Word = 48
+        Html = 49
+        Merge = LetterMergeDocument
+        InAndOutgoingDocument = 50
+        OtherDocument = 51
+        WorkingDocument = 52
+        MailComposeDocument = 53
+        CsvTemplateDocument = 54
+        Native = NativeDocument
+        MergeTemplate = LetterMergeTemplate
+        Annotated = AgendaAnnotatedDocument
+        AgendaItem = 55
+        DotxDocument = 56
     End Enum
 End Namespace

@@ -750,6 +750,11 @@ Namespace Fundamentals.Enums.Designer
       ' Further members that callers use, numbered after the last value in order of first use.
       Text = 3
       xshd = 4
+      Binding_SingleValue = 5
+      Supported = 6
+      None = 7
+      DefaultSelection_present = 8
+      Cell = 9
     End Enum
   End Namespace
 
@@ -775,6 +780,12 @@ Namespace Fundamentals.Enums.Designer
     Public Enum SearchMethod
       Search = 0
       List = 1
+      ' Further members that callers use, numbered after the last value in order of first use.
+      NoSearch = 2
+      ContactList = 3
+      OptionMembers = 4
+      ListMembers = 5
+      AdvancedSearch = 6
     End Enum
   End Namespace
 
@@ -1830,6 +1841,11 @@ Namespace Fundamentals.Model.Configuration
     NONE = 75
     WebServerConfiguration = 76
     ClientConfiguration = 77
+    Notused = 78
+    Undefinited = NotDefined
+    GartaNiaClient = Client
+    DesktopClient = Client
+    VideoConvertSource = VideoConvertor
   End Enum
 End Namespace
 
@@ -1847,7 +1863,7 @@ End Namespace
 
 Namespace Fundamentals.Model.ExternalPublish
   ''' <summary>
-  ''' No member is 0, so an unassigned ExternalPublishSiteType matches none of these sites.
+  ''' None is 0, so an unassigned ExternalPublishSiteType matches none of these sites.
   ''' </summary>
   Public Enum ExternalPublishSiteType
     TelleRaPortalServer = 1
@@ -1856,6 +1872,8 @@ Namespace Fundamentals.Model.ExternalPublish
     SharePointOnline = 4
     ' Further members that callers use, numbered after the last value in order of first use.
     FilenetNordanixAcanto = 5
+    None = 0
+    GartaNia = 6
   End Enum
 End Namespace
 
@@ -2003,6 +2021,12 @@ Namespace Fundamentals.Enums.Workflow
     IntArray = 25
     StringWFP = 26
     StringArrayWFP = 27
+    MetaFormUserPickerManager = AnotherUPUsersManager
+    [Property] = WFProperty
+    PropertyManager = WFPropertyManager
+    HardcodeUserFromDB = HardcodedUser
+    MetaFormUserPickerValue = AnotherUPUser
+    HardCodeUserManager = HardcodedUsersManager
   End Enum
 
   ''' <summary>

@@ -726,5 +726,40 @@ Namespace Fundamentals.Enums
         DocumentFolder_Process_ToDoList_Actions_OU_Forms = 686
         Email_Folder = 687
         ProjectType = 688
+        ' Further members that callers use, numbered after the last value in order of first use.
+        WebStyleSheetItem = 689
+        VirtualRoot = 690
+        AddressBook_CompanyLevel = 691
+        AddressBook_PersonLevel = 692
+        FavouritesAB = 693
+        SearchAB = 694
+        MailGroupsAB = 695
+        InteractionTypeNode = 696
+        WebClientManagementFolder = 697
+        WebClientAgreementFolder = 698
+        WebClientWorkCasesFolder = 699
+        WebClientSettingFolder = 700
+        SourceFolder = 701
+        OutlookLetterMailingListNode = 702
+        OutlookLetterMailingListEntryNode = 703
+        TemplateTaskRoot = 704
+        DesignerFormNode = DesignerForm
+        JournalItemNode = JournalItem
+        AddressTypeNode = AddressType
+        TaskListNode = TaskList
+        ProfileDocumentTypeNode = ProfileDocumentType
+        AddressFormatNode = AddressFormat
+        NumberSeriesNode = NumberSeries
+        EmailTypeNode = EMailType
+        DesignerFormGroupNode = DesignerFormGroup
+        GroupNode = Group
+        IconNode = Icon
+        GeneralNotificationTypeNode = GeneralNotificationType
+        DesignerFieldNode = DesignerField
+        IconFolderNode = IconFolder
+        ProfileContactTypeNode = ProfileContactType
+        ProfileFileTypeNode = ProfileFileType
+        TaskTypeNode = TaskType
+        PhoneTypeNode = PhoneType
     End Enum
 End Namespace

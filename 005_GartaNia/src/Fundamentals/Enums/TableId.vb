@@ -355,5 +355,8 @@ Namespace Fundamentals.Enums
         EmployeeDepartment = 259
         CorrespondenceTemplate = 260
         SimpleForm = 261
+        ' Further members that callers use, numbered after the last value in order of first use.
+        ContactPicker = 262
+        NemSms = 263
     End Enum
 End Namespace

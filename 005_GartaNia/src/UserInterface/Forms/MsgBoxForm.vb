@@ -67,6 +67,11 @@ Public Class MsgBoxForm
         Unknown = 37
         ChooseLocation = 38
         ContinueWithoutDocumentsTest = 39
+        DeleteLabel = 40
+        DeleteCustoms = 41
+        ShowDocument = 42
+        DoNothing = 43
+        RestartGartaNia = 44
     End Enum
 
 End Class

@@ -69,5 +69,24 @@ Namespace Model.AddressBook
             End Set
         End Property
 
+        ''' <summary>
+        ''' The related persons as persons, loaded on first use with the given flags (the form
+        ''' CompanyPart reads); related contacts that are no persons are left out.
+        ''' </summary>
+        Public ReadOnly Property RelatedPersons(ByVal loadAllData As Boolean, ByVal loadCompanyName As Boolean) As GartaNiaDictionary(Of Person, ContactPosition)
+            Get
+                If _RelatedPersons Is Nothing AndAlso Provider IsNot Nothing AndAlso ContactId > 0 Then
+                    _RelatedPersons = Contact.LoadRelatedPersonsByCompanyId(Provider, ContactId, loadAllData, loadCompanyName)
+                End If
+                Dim result As New GartaNiaDictionary(Of Person, ContactPosition)
+                If _RelatedPersons IsNot Nothing Then
+                    For Each rp As Contact In _RelatedPersons.Keys
+                        If TypeOf rp Is Person Then result.Add(DirectCast(rp, Person), _RelatedPersons(rp))
+                    Next
+                End If
+                Return result
+            End Get
+        End Property
+
     End Class
 End Namespace

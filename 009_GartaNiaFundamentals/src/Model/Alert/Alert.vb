@@ -5,7 +5,7 @@ Namespace Model.Alert
     ''' alert is a subclass that keeps its own data packed as XML in CustomData (PackXml/UnpackXml).
     ''' Written from the subclasses, the alert providers and their callers.
     ''' </summary>
-    Public MustInherit Class Alert
+    Partial Public MustInherit Class Alert
         Inherits GartaNiaObject
 
         Private _User As Users.User

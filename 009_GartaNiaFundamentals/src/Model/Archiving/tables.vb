@@ -922,7 +922,7 @@ Namespace Model.Archiving
 					' Custom column names continue after the fixed ones. With NextColumnIndex 16
 					' and three custom fields, the names are c16, c17 and c18. Every custom column
 					' is declared nullable.
-					xmlColumnDefElement = Table.CreateColumnXsdElement(doc, "c" & CStr(NextColumnIndex + customColumnCounter), Table.BaseFieldTypeToOriginalType(currentMetaField.Type), True)
+					xmlColumnDefElement = CreateColumnXsdElement(doc, "c" & CStr(NextColumnIndex + customColumnCounter), Table.BaseFieldTypeToOriginalType(currentMetaField.Type), True)
 					row.AppendChild(xmlColumnDefElement)
 					customColumnCounter += 1
 

@@ -1021,7 +1021,7 @@ Namespace Model.Currency
       If (Not webProvider Is Nothing) Then webProvider.Dispose()
       webProvider = Nothing
 
-      Return (CurrencyCache.FirstOrDefault(Of CurrencyRate)(Function(ByVal x As CurrencyRate) x.CurrencyId = currencyId))
+      Return (CurrencyCache.FirstOrDefault(Function(ByVal x As CurrencyRate) x.CurrencyId = currencyId))
     End Function
 
 #End Region

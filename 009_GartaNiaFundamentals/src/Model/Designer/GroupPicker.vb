@@ -121,7 +121,7 @@ Namespace Model.Designer
         Public Property DefaultValue As GartaNiaObjectList(Of XamlControl.PickerDefaultValue)
             Get
                 If _DefaultValue.Count = 0 Then
-                    _DefaultValue.Add(New XamlControl.PickerDefaultValue(XamlControl.PickerDefaultValue.DefaultValues.Defaultvalue_notset))
+                    _DefaultValue.Add(New XamlControl.PickerDefaultValue(XamlControl.PickerDefaultValue.ValueType.NotSet))
                     _DefaultValueString = PickerDefaultValue.ToDefaultValueString(_DefaultValue)
                 End If
                 Return _DefaultValue

@@ -163,7 +163,7 @@ Namespace Model.Designer
                 ' control, so a previous parent keeps IsMirrorField = True.
                 If Not _ParentField Is Nothing Then
                     'set the field name for this XamlControl
-                    ParentFieldName = XamlControl.GetNameForMirrorFieldParentXamlControl(_ParentField, Me.Provider)
+                    ParentFieldName = GetNameForMirrorFieldParentXamlControl(_ParentField, Me.Provider)
                     'set IsMirrorField to true of the ParentField
                     _ParentField.IsMirrorField = True
                 Else
@@ -191,7 +191,7 @@ Namespace Model.Designer
             If Not _ParentField Is Nothing Then
                 Me.Label = parentXamlControl.Label
                 LabelWidth = parentXamlControl.LabelWidth
-                ParentFieldName = XamlControl.GetNameForMirrorFieldParentXamlControl(parentXamlControl, Me.Provider)
+                ParentFieldName = GetNameForMirrorFieldParentXamlControl(parentXamlControl, Me.Provider)
                 ToolTip = _ParentField.ToolTip
                 'set IsMirrorField to true of the ParentField
                 _ParentField.IsMirrorField = True

@@ -480,7 +480,7 @@ Public Class TabControl
     Private ReadOnly Property MetaFormSkinList As GartaNiaObjectList(Of MetaFormSkin)
         Get
             If Me._MetaFormSkinList Is Nothing Then
-                Me._MetaFormSkinList = GartaNia.Fundamentals.Model.Designer.MetaFormSkin.LoadAll(Me.Provider)
+                Me._MetaFormSkinList = GartaNia.Fundamentals.Model.MetaFormSkin.LoadAll(Me.Provider)
             End If
             Return Me._MetaFormSkinList
         End Get

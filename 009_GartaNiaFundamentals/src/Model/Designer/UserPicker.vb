@@ -230,7 +230,7 @@ Namespace Model.Designer
 				Return ConvertPickerSearchMethodToString(Me.SearchMethod)
 			End Get
 			Set(value As String)
-				Me.SearchMethod = XamlControl.ConvertStringToPickerSearchMethod(value)
+				Me.SearchMethod = ConvertStringToPickerSearchMethod(value)
 			End Set
 		End Property
 		''' <summary>

@@ -115,7 +115,7 @@ Namespace Model.DocumentNaming
                 ' The name is built once and cached. Later reads, and changes to the action type,
                 ' do not rebuild it unless the setter resets it to Nothing.
                 If _GeneratedDocumentName Is Nothing Then
-                    Me.Number.FixFileName() 'We must fix possible charaters that cannot be allowed in a filename.
+                    Gartania.StringHelperFunctions.String.FixFileName(Me.Number) 'We must fix possible charaters that cannot be allowed in a filename.
 
                     Dim root As Integer
                     ' Integer division puts 5000 document ids in each folder, numbered from 1. For
@@ -138,7 +138,7 @@ Namespace Model.DocumentNaming
                     ' The version part is left-padded to eight characters. For example, 1.0 has
                     ' length 3, so five zeros give "00001.0". A version longer than eight
                     ' characters makes Substring throw ArgumentOutOfRangeException.
-                    _GeneratedDocumentName = Me.Number.FixFileName() & "-" & "00000000".Substring(intVersionLength)
+                    _GeneratedDocumentName = Gartania.StringHelperFunctions.String.FixFileName(Me.Number) & "-" & "00000000".Substring(intVersionLength)
                     _GeneratedDocumentName &= MajorVersion.ToString & "." & MinorVersion.ToString
                     'Was this a pdf or pdfa conversion?
                     If ActionType = Enums.ActionType.CreateNewDocumentAsPDF Then

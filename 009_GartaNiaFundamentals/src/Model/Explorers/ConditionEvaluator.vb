@@ -401,8 +401,8 @@ Namespace Model.Explorers
                 If (String.IsNullOrEmpty(condition)) Then Return False
                 If Not skipCheckCondition Then
                     ' Reading Me.Document or Me.File may load the object by id here.
-                    If Me.Document IsNot Nothing AndAlso CellFormattingRules.ExplorerCellFormattingRule.IsConditionSupportedForFilesOnly(provider, condition) Then Return False 'falls
-                    If Me.File IsNot Nothing AndAlso CellFormattingRules.ExplorerCellFormattingRule.IsConditionSupportedForDocumentsOnly(provider, condition) Then Return False 'documents
+                    If Me.Document IsNot Nothing AndAlso ExplorerCellFormattingRule.IsConditionSupportedForFilesOnly(provider, condition) Then Return False 'falls
+                    If Me.File IsNot Nothing AndAlso ExplorerCellFormattingRule.IsConditionSupportedForDocumentsOnly(provider, condition) Then Return False 'documents
                 End If
                 ' Rebuilt on every call, so no value from an earlier condition carries over.
                 _ConditionValues = New GartaNiaDictionary(Of String, Object)

@@ -129,7 +129,7 @@ Public Class ObjectCustomFieldValue
                     partList = document.PartList
                 End If
 
-                fieldExtractor = New FieldExtractor(provider, document, partList:=document.PartList, createChildDocument:=True)
+                fieldExtractor = New FieldExtractor(provider, document, Nothing, document.PartList, False, Nothing)
             Case TableId.File
                 Dim file As File
                 file = File.LoadById(provider, recordId, True, False, False, False, False, False)
@@ -139,7 +139,7 @@ Public Class ObjectCustomFieldValue
                 currentCustomData = file.CustomData
                 partList = file.PartList
 
-                fieldExtractor = New FieldExtractor(provider, file:=file, partList:=file.PartList, createChildDocument:=True)
+                fieldExtractor = New FieldExtractor(provider, Nothing, file, file.PartList, False, Nothing)
             Case TableId.Contact
                 Dim contact As Contact
                 contact = contact.LoadById(provider, recordId, True, False)

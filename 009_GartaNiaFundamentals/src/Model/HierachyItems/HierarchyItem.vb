@@ -181,7 +181,7 @@ Namespace Model.HierachyItems
                 If (Type = NodeType.OrganizationalUnit) Then
                     ' Assumes any item typed OrganizationalUnit is an OrganizationalUnit instance.
                     ' Otherwise the cast throws InvalidCastException.
-                    Dim ou As OrganizationalUnit = CType(Me, OrganizationalUnit)
+                    Dim ou As Organization.OrganizationalUnit = CType(Me, Organization.OrganizationalUnit)
                     Return OrderInDnwe.ToString & ou.Sorting.ToString & "|" & DisplayName
                 Else
                     Return OrderInDnwe.ToString & "|" & DisplayName
@@ -401,7 +401,7 @@ Namespace Model.HierachyItems
                     hierarchyDocument.Description = .Description
                     hierarchyDocument.DisplayName = .Title
                     hierarchyDocument.HasAttachment = .HasAttachment
-                    hierarchyDocument(True) = CType(objectData, Document)
+                    hierarchyDocument.Document(True) = CType(objectData, Model.Document)
                     hierarchyDocument.DocumentTypeId = .DocumentTypeId
                     hierarchyDocument.Extension = .Extension
                     hierarchyDocument.FileId = .FileId

@@ -241,7 +241,7 @@ Namespace Model.LetterMailing
         .AddressPriority = CType(GetInteger(currentElement, "addressPriority"), AddressPriority)
         .Sender = GetInteger(currentElement, "sender")
         .Sender_DisplayName = GetString(currentElement, "sender_DisplayName")
-        .AddressType = CType(GetInteger(currentElement, "addressType"), Global.GartaNia.Fundamentals.Model.AddressBook.AddressType)
+        .AddressType = CType(GetInteger(currentElement, "addressType"), Enums.AddressType)
         If currentElement("address") IsNot Nothing Then
           .Address = Address.FromXml(provider, currentElement, "address")
         End If

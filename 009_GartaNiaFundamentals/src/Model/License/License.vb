@@ -1701,7 +1701,7 @@ Public Class License
       Return False
     End If
 
-    Dim usersModule As Model.LicenseManager.LicenseModule = license.GetLicenseModule(Model.LicenseManager.LicenseType.ConcurrentUsers)
+    Dim usersModule As LicenseModule = license.GetLicenseModule(LicenseType.ConcurrentUsers)
     If usersModule Is Nothing Then
       allowedCount = 0
       Return False

@@ -373,6 +373,14 @@ Namespace Model.LicenseManager
             End Try
         End Function
 
+        ''' <summary>
+        ''' Decrypts a value stored without a key of its own (setting values), as License does with
+        ''' the empty key.
+        ''' </summary>
+        Public Shared Function DecryptData(ByVal cryptString As String) As String
+            Return DecryptData(cryptString, String.Empty)
+        End Function
+
         Friend Shared Function DecryptData(ByVal bytes() As Byte, ByVal key As String) As String
             Try
                 Dim CryptoService As New TripleDESCryptoServiceProvider

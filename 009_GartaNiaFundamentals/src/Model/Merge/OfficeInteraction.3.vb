@@ -884,7 +884,7 @@ Namespace Model.Merge
           mergeFieldData.SetValue(Me.Provider.CurrentUser.UserName, MergeValueType.Normal)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_OrganizationUnit) Then
-        Dim theDocument As GartaNia.Fundamentals.Model.DocumentsAndFiles.Document = CType(Me._Document, GartaNia.Fundamentals.Model.DocumentsAndFiles.Document)
+        Dim theDocument As GartaNia.Fundamentals.Model.Document = CType(Me._Document, GartaNia.Fundamentals.Model.Document)
         If (theDocument IsNot Nothing) AndAlso
            (theDocument.File(True, False, False, False) IsNot Nothing) Then
           mergeFieldData.SetValue(theDocument.File(True, False, False, False).NearestOUName, MergeValueType.Normal)

@@ -208,22 +208,22 @@ Namespace Model.Merge
                     ' The creator is passed without a null check here, unlike the manager
                     ' variants, which exit first. AliasType selects which of the user's addresses
                     ' is used.
-                    FillWithAddressOtherType(mergeFieldData, ModelParentFile.CreatedBy, mergeFieldData.AliasType)
+                    FillWithAddressOtherType(mergeFieldData, ModelParentFile.CreatedBy, mergeFieldData.AliasType, mergeFieldData.PartTableId())
 
                 Case GartaniaBuiltInField.ParentFileCreatedByManagerHomeAddress
                     ' Nothing runs after the Select, so Exit Sub here has the same effect as Exit
                     ' Select. The field stays unset when the creator or the manager is missing.
                     If ModelParentFile.CreatedBy Is Nothing OrElse ModelParentFile.CreatedBy.Manager Is Nothing Then Exit Sub
-                    FillWithAddressOtherType(mergeFieldData, ModelParentFile.CreatedBy.Manager, mergeFieldData.AliasType)
+                    FillWithAddressOtherType(mergeFieldData, ModelParentFile.CreatedBy.Manager, mergeFieldData.AliasType, mergeFieldData.PartTableId())
 
                 Case GartaniaBuiltInField.ParentFileLastEditedByHomeAddress
                     ' The last editor is passed as is. AliasType selects the address kind, as for
                     ' the creator.
-                    FillWithAddressOtherType(mergeFieldData, ModelParentFile.LastEditedBy, mergeFieldData.AliasType)
+                    FillWithAddressOtherType(mergeFieldData, ModelParentFile.LastEditedBy, mergeFieldData.AliasType, mergeFieldData.PartTableId())
 
                 Case GartaniaBuiltInField.ParentFileLastEditedByManagerHomeAddress
                     If ModelParentFile.LastEditedBy Is Nothing OrElse ModelParentFile.LastEditedBy.Manager Is Nothing Then Exit Sub
-                    FillWithAddressOtherType(mergeFieldData, ModelParentFile.LastEditedBy.Manager, mergeFieldData.AliasType)
+                    FillWithAddressOtherType(mergeFieldData, ModelParentFile.LastEditedBy.Manager, mergeFieldData.AliasType, mergeFieldData.PartTableId())
 
                 Case GartaniaBuiltInField.ParentFileCreatedByOtherPhone
                     ' AliasType selects which of the creator's phone numbers fills the field.

@@ -300,7 +300,7 @@ Namespace Model.Merge
                 ' This assigns the cached contact type onto the contact object itself, so the
                 ' caller's contact is changed as a side effect.
                 If Not _AddressContact.ContactTypeIsLoaded Then
-                    _AddressContact.ContactType = ContactDesignCollectionCache(_AddressContact.ContactTypeId)
+                    _AddressContact.ContactType = ContactDesignCollectionCache.ContactType(_AddressContact.ContactTypeId)
                 End If
                 Dim contactForm As MetaForms.Form = ContactDesignCollectionCache.ContactForm(_AddressContact.ContactTypeId, _AddressContact.Type, Nothing)
                 If contactForm IsNot Nothing Then
@@ -1393,7 +1393,7 @@ Namespace Model.Merge
             ' case-insensitive. A default country id of 0 or less shows every country.
             If ExcludeCountryId > 0 Then
                 Dim excludedCountry As Country = AllCountries.Where(Function(o As Country) o.CountryId = ExcludeCountryId).FirstOrDefault
-                If excludedCountry IsNot Nothing AndAlso excludedCountry.CountryAliases(True) IsNot Nothing AndAlso excludedCountry.CountryAliases(True).Count > 0 AndAlso 0 < excludedCountry.CountryAliases(True).Where(Function(o As CountryAlias) o.Name.ToLower.Trim = country.ToLower.Trim).Count Then
+                If excludedCountry IsNot Nothing AndAlso excludedCountry.CountryAliases(True) IsNot Nothing AndAlso excludedCountry.CountryAliases(True).Count > 0 AndAlso 0 < excludedCountry.CountryAliases(True).Where(Function(o As CountryAlias) o.CountryAlias.ToLower.Trim = country.ToLower.Trim).Count Then
                     Return String.Empty
                 End If
             End If
@@ -1539,9 +1539,9 @@ Namespace Model.Merge
             ' format.
             Dim addressFormatCountry As AddressFormatCountry = GetAddressFormatCountry(addressFormat, country, allCountries)
             If addressFormatCountry IsNot Nothing Then
-                Return addressFormatCountry(templateType)
+                Return addressFormatCountry.Template(templateType)
             End If
-            Return addressFormat(templateType)
+            Return addressFormat.Template(templateType)
         End Function
         ''' <summary>
         ''' The template type is not used here. The person's country wins whenever it is non-empty,
@@ -1584,7 +1584,7 @@ Namespace Model.Merge
                     If currentCountry.CountryAliases(True) IsNot Nothing AndAlso currentCountry.CountryAliases(True).Count > 0 Then
                         ' Countries are searched in list order, and the first one with a matching
                         ' alias wins. The comparison is trimmed and case-insensitive.
-                        Dim countryAlias As CountryAlias = currentCountry.CountryAliases(True).Where(Function(o As CountryAlias) o.Name.ToLower.Trim = country).FirstOrDefault
+                        Dim countryAlias As CountryAlias = currentCountry.CountryAliases(True).Where(Function(o As CountryAlias) o.CountryAlias.ToLower.Trim = country).FirstOrDefault
                         If countryAlias IsNot Nothing Then
                             result = countryAlias.CountryId
                             Exit For

@@ -127,7 +127,7 @@ Namespace Model.Notification
       ' written.
       SetAttribute(result, "datetime", DateTime)
       SetAttribute(result, "userId", UserId)
-      SetAttribute(result, "result", Result)
+      SetAttribute(result, "result", Me.Result)
       SetAttribute(result, "text", Text)
       Return result
     End Function

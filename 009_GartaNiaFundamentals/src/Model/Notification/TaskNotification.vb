@@ -779,7 +779,7 @@ Namespace Model.Notification
                   part.FormFieldId = DirectCast(xamlControl, PartPicker).Field.FieldId
                   part.FieldName = DirectCast(xamlControl, PartPicker).Field.Name
                   part.FieldLabel = DirectCast(xamlControl, PartPicker).Field.Label
-                  part.SetImageData(True) = control.IconId
+                  part.IconId(True) = control.IconId
                   GartaNiaObject.AddPartToParts(part, taskNotification.PartList)
                 ElseIf control.TableId = TableId.Companies Then
                   Dim part As CompanyPart = CompanyPart.Create(provider)
@@ -791,7 +791,7 @@ Namespace Model.Notification
                   part.FormFieldId = DirectCast(xamlControl, PartPicker).Field.FieldId
                   part.FieldName = DirectCast(xamlControl, PartPicker).Field.Name
                   part.FieldLabel = DirectCast(xamlControl, PartPicker).Field.Label
-                  part.SetImageData(True) = control.IconId
+                  part.IconId(True) = control.IconId
                   GartaNiaObject.AddPartToParts(part, taskNotification.PartList)
                 End If
               End If

@@ -240,6 +240,8 @@ Namespace Model.PerfomanceTest
       Success = 2
       Failed = 3
       Canceled = 4
+      ' The state the database provider starts a run in before it knows the outcome.
+      Unknown = 5
     End Enum
 
 #End Region

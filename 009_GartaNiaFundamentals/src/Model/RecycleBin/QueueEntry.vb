@@ -66,7 +66,7 @@ Namespace Model.RecycleBin
 			' optional attribute is absent.
 			DocumentTypeList = New GartaNiaObjectList(Of DocumentType)()
 			DocumentTypeListString = ""
-			DocumentDirectionList = New GartaNiaObjectList(Of DocumentDirection)()
+			DocumentDirectionList = New GartaNiaObjectList(Of Enums.DocumentDirection)()
 			DocumentDirectionListString = ""
 			DocumentStatusList = New GartaNiaObjectList(Of DocumentStatus)()
 			DocumentStatusListString = ""
@@ -108,7 +108,7 @@ Namespace Model.RecycleBin
 		Public Property Status() As QueueEntryStatus
 		Public Property DocumentTypeList() As GartaNiaObjectList(Of DocumentType)
 		Public Property DocumentTypeListString() As String
-		Public Property DocumentDirectionList() As GartaNiaObjectList(Of DocumentDirection)
+		Public Property DocumentDirectionList() As GartaNiaObjectList(Of Enums.DocumentDirection)
 		Public Property DocumentDirectionListString() As String
 		Public Property DocumentStatusList() As GartaNiaObjectList(Of DocumentStatus)
 		Public Property DocumentStatusListString() As String

@@ -41,13 +41,20 @@ Namespace Model.Setting
         ''' </summary>
         Public Property AllowUserSetting As Boolean
 
+        Private _IsUserSetting As Boolean?
+
         ''' <summary>
-        ''' True when the user has given the setting a value of his own.
+        ''' True when the user has given the setting a value of his own: as the database row says
+        ''' when a provider has set it, else whether a user value is present.
         ''' </summary>
-        Public ReadOnly Property IsUserSetting As Boolean
+        Public Property IsUserSetting As Boolean
             Get
+                If _IsUserSetting.HasValue Then Return _IsUserSetting.Value
                 Return Not String.IsNullOrEmpty(_ValueUserString)
             End Get
+            Set(value As Boolean)
+                _IsUserSetting = value
+            End Set
         End Property
 
         ''' <summary>

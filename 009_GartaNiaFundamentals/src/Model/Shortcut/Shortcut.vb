@@ -187,8 +187,8 @@ Namespace Model.Shortcut
             Dim parentNodeId As Integer = parentNode.Id
             Dim parentNodeType As GartaNia.Fundamentals.Enums.NodeType = parentNode.NodeType
             'shortcut for random document
-            If TypeOf parentNode Is Document AndAlso DirectCast(parentNode, Document).IsShortCut Then
-                parentNodeId = DirectCast(parentNode, Document).ShortCutId
+            If TypeOf parentNode Is Model.Nodes.Document AndAlso DirectCast(parentNode, Model.Nodes.Document).IsShortCut Then
+                parentNodeId = DirectCast(parentNode, Model.Nodes.Document).ShortCutId
                 parentNodeType = GartaNia.Fundamentals.Enums.NodeType.ShortCut
             End If
             Return LoadAllByParent(provider, parentNodeId, parentNodeType)

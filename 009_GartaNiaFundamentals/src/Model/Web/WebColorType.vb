@@ -122,5 +122,44 @@ Namespace Model.Web
             If provider Is Nothing Then Throw New ArgumentNullException("provider")
             Return provider.WebColorType.CheckName(WebStyleSheetId, name)
         End Function
+
+        ''' <summary>Matches the id in a css class of the form class="Color12_0_back" (the digits only).</summary>
+        Public Shared ReadOnly WebColorTypeIdCssClassRegEx As New System.Text.RegularExpressions.Regex("(?<=class=[""']Color)\d+(?=_\d+_((fore)|(back))[""'])", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+
+        ''' <summary>Matches the guid in a css class of the form class="Color{guid}_0_back" (the guid only).</summary>
+        Public Shared ReadOnly ColorCssClassGuidRegEx As New System.Text.RegularExpressions.Regex("(?<=class=[""']Color)[0-9a-f]{8}-[0-9a-f]{4}-[0-9a-f]{4}-[0-9a-f]{4}-[0-9a-f]{12}(?=_\d+_((fore)|(back))[""'])", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+
+        ''' <summary>The colour type as a WebColorType element; its ids are written as "0" and it stays
+        ''' identified by webColorTypeGuid.</summary>
+        Public Function ExportToXml(ByVal provider As Provider, ByVal currentXmlDocument As System.Xml.XmlDocument) As String
+            Dim currentElement As System.Xml.XmlElement = currentXmlDocument.CreateElement("WebColorType")
+            Dim workElement As System.Xml.XmlElement = ToXml(currentElement)
+            If workElement.HasAttribute("webColorTypeId") Then workElement.Attributes("webColorTypeId").Value = "0"
+            If workElement.HasAttribute("webInUseItemId") Then workElement.Attributes("webInUseItemId").Value = "0"
+            Return workElement.OuterXml
+        End Function
+
+        Public Shared Function ImportFromXml(ByVal provider As Provider, ByVal webColorTypeXmlString As String, ByRef webSerializableObject As WebSerializableObject) As WebColorType
+            Dim xmlDocument As New System.Xml.XmlDocument()
+            xmlDocument.XmlResolver = Nothing
+            xmlDocument.LoadXml(webColorTypeXmlString)
+            Dim currentElement As System.Xml.XmlElement = xmlDocument.DocumentElement
+            If currentElement.Name <> GetType(WebColorType).Name Then Throw New ArgumentException(String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", GetType(WebColorType).Name, currentElement.Name))
+
+            Dim result As New WebColorType(provider)
+            result.Name = webSerializableObject.GetStringWithDefault(currentElement, "name")
+            result.SystemType = CType(webSerializableObject.GetEnumValueWithDefault(currentElement, "systemType", GetType(Model.Web.WebColorTypeSystemType)), Model.Web.WebColorTypeSystemType)
+            result.WebColorTypeGuid = webSerializableObject.GetGuidWithDefault(currentElement, "webColorTypeGuid")
+            result.DefaultValue = webSerializableObject.GetStringWithDefault(currentElement, "defaultValue")
+            result.Index = webSerializableObject.GetIntegerWithDefault(currentElement, "index")
+            result.Created = webSerializableObject.GetDateWithDefault(currentElement, "created")
+            result.CreatedBy = webSerializableObject.GetIntegerWithDefault(currentElement, "createdBy")
+            result.LastEdited = webSerializableObject.GetDateWithDefault(currentElement, "lastEdited")
+            result.LastEditedBy = webSerializableObject.GetIntegerWithDefault(currentElement, "lastEditedBy")
+            result.Type = CType(webSerializableObject.GetIntegerWithDefault(currentElement, "type"), NodeType)
+            ' The id of the exporting installation is not kept.
+            result.WebColorTypeId = 0
+            Return result
+        End Function
     End Class
 End Namespace

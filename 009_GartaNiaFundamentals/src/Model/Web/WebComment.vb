@@ -115,7 +115,7 @@ Namespace Model.Web
             Return provider.WebComment.Save(webComment, skipLastEdited)
         End Function
 
-        Public Function Save(skipLastEdited As Boolean) As Int32
+        Public Function Save(Optional skipLastEdited As Boolean = False) As Int32
             Return Provider.WebComment.Save(Me, skipLastEdited)
         End Function
 

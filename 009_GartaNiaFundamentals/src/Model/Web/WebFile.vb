@@ -144,5 +144,91 @@ Namespace Model.Web
             If provider Is Nothing Then Throw New ArgumentNullException("provider")
             Return provider.WebFile.LoadDocumentStreamImagesByDocumentIds(documentIds, loadData)
         End Function
+
+        ''' <summary>Matches the id of a web file in an img src of the form "~/fs/18.png" (the digits only).</summary>
+        Public Shared ReadOnly WebFileIdImgSrcRegEx As New System.Text.RegularExpressions.Regex("(?<=<img\b[^>]*src\s*=\s*['""]~/fs/)\d+(?=\.[^'""]*['""])", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+
+        ''' <summary>Matches the guid of a web file in an img src of the form "~/fs/{guid}.png" (the guid only).</summary>
+        Public Shared ReadOnly GuidImgSrcRegEx As New System.Text.RegularExpressions.Regex("(?<=<img\b[^>]*src\s*=\s*['""]~/fs/)[0-9a-f]{8}-[0-9a-f]{4}-[0-9a-f]{4}-[0-9a-f]{4}-[0-9a-f]{12}(?=\.[^'""]*['""])", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+
+        ''' <summary>The path under which the site serves the file: relativePath &amp; "fs/" &amp; id &amp; extension.</summary>
+        Public Function GetVirtualPath(ByVal relativePath As String) As String
+            Return relativePath & "fs/" & WebFileId.ToString() & Extension
+        End Function
+
+        ''' <summary>The file's place on disk under the application root (appRoot\fs\id.extension).</summary>
+        Private Function GetPhysicalPath(ByVal appRoot As String) As String
+            Return System.IO.Path.Combine(System.IO.Path.Combine(appRoot, "fs"), WebFileId.ToString() & Extension)
+        End Function
+
+        ''' <summary>Writes the data to appRoot\fs when an application root is given.</summary>
+        Private Sub WriteToDisk(ByVal appRoot As String)
+            If String.IsNullOrEmpty(appRoot) OrElse Data Is Nothing OrElse WebFileId <= 0 Then Return
+            Dim path As String = GetPhysicalPath(appRoot)
+            System.IO.Directory.CreateDirectory(System.IO.Path.GetDirectoryName(path))
+            System.IO.File.WriteAllBytes(path, Data)
+        End Sub
+
+        Public Shared Function LoadById(ByVal provider As Provider, webFileId As Int32, appRoot As String, relativePath As String) As GartaNia.Fundamentals.Model.Web.WebFile
+            Return LoadById(provider, webFileId, False, appRoot, relativePath)
+        End Function
+
+        ''' <summary>Loads the file; with an application root the file is also written to disk
+        ''' when it is not there yet, so that its virtual path can be served.</summary>
+        Public Shared Function LoadById(ByVal provider As Provider, webFileId As Int32, loadData As Boolean, appRoot As String, relativePath As String) As GartaNia.Fundamentals.Model.Web.WebFile
+            Dim result As WebFile = LoadById(provider, webFileId, loadData)
+            If result IsNot Nothing AndAlso Not String.IsNullOrEmpty(appRoot) AndAlso Not System.IO.File.Exists(result.GetPhysicalPath(appRoot)) Then
+                If result.Data Is Nothing Then result = LoadById(provider, webFileId, True)
+                If result IsNot Nothing Then result.WriteToDisk(appRoot)
+            End If
+            Return result
+        End Function
+
+        ''' <summary>Saves the file and, with an application root, writes it to disk under its new id.</summary>
+        Public Function Save(ByVal appRoot As String, ByVal relativePath As String) As Int32
+            WebFileId = Provider.WebFile.Save(Me)
+            WriteToDisk(appRoot)
+            Return WebFileId
+        End Function
+
+        ''' <summary>The file as a WebFile element; webFileId and parentId are written as "0" so the XML
+        ''' holds no database ids (the import places the file by the parentGuid the caller adds).</summary>
+        Public Function ExportToXml(ByVal provider As Provider, ByVal currentXmlDocument As System.Xml.XmlDocument) As String
+            Dim currentElement As System.Xml.XmlElement = currentXmlDocument.CreateElement("WebFile")
+            Dim workElement As System.Xml.XmlElement = ToXml(currentElement)
+            If workElement.HasAttribute("webFileId") Then workElement.Attributes("webFileId").Value = "0"
+            If workElement.HasAttribute("parentId") Then workElement.Attributes("parentId").Value = "0"
+            Return workElement.OuterXml
+        End Function
+
+        Public Shared Function ImportFromXml(ByVal provider As Provider, ByVal webFileXmlString As String, ByRef webSerializableObject As WebSerializableObject) As WebFile
+            Dim xmlDocument As New System.Xml.XmlDocument()
+            xmlDocument.XmlResolver = Nothing
+            xmlDocument.LoadXml(webFileXmlString)
+            Dim currentElement As System.Xml.XmlElement = xmlDocument.DocumentElement
+            If currentElement.Name <> GetType(WebFile).Name Then Throw New ArgumentException(String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", GetType(WebFile).Name, currentElement.Name))
+
+            Dim result As New WebFile(provider)
+            result.Name = webSerializableObject.GetStringWithDefault(currentElement, "name")
+            result.Created = webSerializableObject.GetDateWithDefault(currentElement, "created")
+            result.CreatedBy = webSerializableObject.GetIntegerWithDefault(currentElement, "createdBy")
+            result.Data = webSerializableObject.GetByteArrayWithDefault(currentElement, "data")
+            result.DataSize = webSerializableObject.GetIntegerWithDefault(currentElement, "dataSize")
+            result.Extension = webSerializableObject.GetStringWithDefault(currentElement, "extension")
+            result.IsImage = webSerializableObject.GetBooleanWithDefault(currentElement, "isImage")
+            result.ImageHeight = webSerializableObject.GetIntegerWithDefault(currentElement, "imageHeight")
+            result.ImageWidth = webSerializableObject.GetIntegerWithDefault(currentElement, "imageWidth")
+            result.ImageThumb = webSerializableObject.GetByteArrayWithDefault(currentElement, "imageThumb")
+            result.WebFileGuid = webSerializableObject.GetGuidWithDefault(currentElement, "webFileGuid")
+            result.LastEdited = webSerializableObject.GetDateWithDefault(currentElement, "lastEdited")
+            result.LastEditedBy = webSerializableObject.GetIntegerWithDefault(currentElement, "lastEditedBy")
+            result.LastUploaded = webSerializableObject.GetDateWithDefault(currentElement, "lastUploaded")
+            result.LastUploadedBy = webSerializableObject.GetIntegerWithDefault(currentElement, "lastUploadedBy")
+            ' Ids of the exporting installation are not kept; the caller places the file.
+            result.WebFileId = 0
+            result.ParentId = 0
+            result.DocumentId = 0
+            Return result
+        End Function
     End Class
 End Namespace

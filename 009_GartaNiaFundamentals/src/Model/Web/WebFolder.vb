@@ -109,5 +109,21 @@ Namespace Model.Web
             If provider Is Nothing Then Throw New ArgumentNullException("provider")
             Return provider.WebFolder.LoadByGuid(webFolderGuid)
         End Function
+
+        ''' <summary>Id of the folder that uploaded and imported images go into (path "Images/Upload"); 0 (the root) when there is none.</summary>
+        Public Shared Function GetImagesUploadFolderId(ByVal provider As Provider) As Integer
+            Return GetFolderIdByPath(provider, "Images/Upload")
+        End Function
+
+        ''' <summary>Id of the folder that generated style sheets go into (path "Stylesheets"); 0 (the root) when there is none.</summary>
+        Public Shared Function GetStylesheetsFolderId(ByVal provider As Provider) As Integer
+            Return GetFolderIdByPath(provider, "Stylesheets")
+        End Function
+
+        Private Shared Function GetFolderIdByPath(ByVal provider As Provider, ByVal webFolderPath As String) As Integer
+            Dim folder As WebFolder = LoadByPath(provider, webFolderPath)
+            If folder Is Nothing Then Return 0
+            Return folder.WebFolderId
+        End Function
     End Class
 End Namespace

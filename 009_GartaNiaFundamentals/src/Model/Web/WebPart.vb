@@ -267,7 +267,7 @@ Namespace Model.Web
       ' The unpublished parts are the ones loaded and rewritten.
       Dim webParts = WebPart.LoadByWebSiteId(provider, webSite.WebSiteId, False)
 
-      For Each part In webParts.Where(Function(w) w.Type = "DocumentListWebPart" OrElse w.Type = "PictureSliderWebPart")
+      For Each part As WebPart In webParts.Where(Function(w) w.Type = "DocumentListWebPart" OrElse w.Type = "PictureSliderWebPart")
         ' A failure on one part skips only that part; the others are still processed.
         Try
           Dim propertiesAsXml As New XmlDocument

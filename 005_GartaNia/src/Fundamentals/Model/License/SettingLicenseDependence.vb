@@ -145,6 +145,10 @@ Namespace Fundamentals.Model.License
             LoadFromDB = 1
             ShowInUI = 2
             LoadAndShow = 3
+            ' Further members that callers use, numbered after the last value in order of first use.
+            No = NotLoadAndNotShow
+            Hide = 4
+            Unknow = 8
         End Enum
 
         <Flags>

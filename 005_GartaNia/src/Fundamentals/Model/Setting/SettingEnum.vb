@@ -2665,6 +2665,7 @@ Namespace Fundamentals.Model.Setting
         SigningAPIUrl = 2717
         SigningInstallationId = 2718
         SigningAPIKey = 2719
+        UserVariable_WorkflowVersion = 2720
     End Enum
 
 End Namespace

@@ -19,5 +19,9 @@ Public Enum SignerType
     ''' External signatures e.g. BankID certificates.
     ''' </summary>
     ExternalSigner = 2
+    ' Further members that callers use, numbered after the last value in order of first use.
+    Undefined = Unknown
+    Internal = InternalSigner
+    External = ExternalSigner
 End Enum
 End Namespace

@@ -31,5 +31,12 @@ Public Enum SigningApiErrorType
     ''' Used for bad request errors.
     ''' </summary>
     BadRequest = 6
+    ' Further members that callers use, numbered after the last value in order of first use.
+    UnknownError = OtherError
+    NoInternet_ConnectionFailure = UnableToConnect
+    BadRequest_400 = BadRequest
+    Unauthorized_401 = Unauthorized
+    NotFound_404 = ObjectNotFound
+    Conflict_409 = Conflict
 End Enum
 End Namespace

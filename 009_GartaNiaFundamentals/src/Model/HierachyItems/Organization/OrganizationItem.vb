@@ -751,7 +751,7 @@ Namespace Model.HierachyItems.Organization
       ' grouped by type rather than kept in input order. Duplicate ids are passed through
       ' unchanged.
       For Each currentNodeType As NodeType In nodeTypes
-        entities.AddRange(provider.OrganizationHierachy.LoadByIdList(String.Join(",", (From d In linkItems Where d.NodeType = currentNodeType Select d.NodeId.ToString()).ToArray), _
+        entities.AddRange(provider.OrganizationHierachy.LoadByIdList(String.Join(",", (From d In linkItems Where d.NodeType = currentNodeType Select nodeIdText = d.NodeId.ToString()).ToArray), _
           currentNodeType, searchResultViewId, localOffsetHoursSummer, localOffsetHoursWinter, dateFormat, timeFormat, cultureName))
       Next
       Return entities

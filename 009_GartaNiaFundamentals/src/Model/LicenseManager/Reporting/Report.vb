@@ -578,7 +578,7 @@ Namespace Model.LicenseManager.Reporting
 			If (ServerReportId > 0) Then SetAttribute(element, "serverReportId", ServerReportId)
 			If (Not String.IsNullOrEmpty(ReportName)) Then SetAttribute(element, "reportName", ReportName)
 			If (Not String.IsNullOrEmpty(Description)) Then SetAttribute(element, "description", Description)
-			SetAttribute(Of Integer)(element, "tableId", CType(TableId, Integer))
+			SetAttribute(element, "tableId", CType(TableId, Integer))
 			SetAttribute(element, "generic", Generic)
 			SetAttribute(element, "active", Active)
 			SetAttribute(element, "generateAtStartup", GenerateAtStartup)
@@ -596,7 +596,7 @@ Namespace Model.LicenseManager.Reporting
 			' The field is used instead of the property so that serialising does not trigger the
 			' lazy load by ReportId. Relations that were never loaded are left out.
 			_ReportTypeRelations?.ToXml(element, "reportTypeRelations")
-			SetAttribute(Of Integer)(element, "showMode", CType(ShowMode, Integer))
+			SetAttribute(element, "showMode", CType(ShowMode, Integer))
 			Return element
 
 		End Function

@@ -399,7 +399,7 @@ Namespace Model.Providers.Database
             ' Requires exactly ten digits, a CPR license, and no contact already found with that
             ' CPR. For example, "1234567890" passes, while "123456-7890" fails because of the
             ' hyphen. Char.IsDigit also accepts non-ASCII Unicode digits.
-            If stringForSearch.Length = 10 AndAlso stringForSearch.All(Function(ch) Char.IsDigit(ch)) AndAlso License.HasModule(Fundamentals.Model.License.LicenseType.CPR) AndAlso Not contactList.Any(Function(c) c.CPR = stringForSearch) Then
+            If stringForSearch.Length = 10 AndAlso stringForSearch.All(Function(ch) Char.IsDigit(ch)) AndAlso License.HasModule(Fundamentals.Model.License.LicenseType.CPR) AndAlso Not contactList.Any(Function(c) TypeOf c Is Fundamentals.Model.AddressBook.Person AndAlso CType(c, Fundamentals.Model.AddressBook.Person).CPR = stringForSearch) Then
                 If tableId = Fundamentals.Enums.TableId.Users_Person OrElse tableId = Fundamentals.Enums.TableId.Users_Combined_Contact Then
                     ' A searchSource of 0 is the enum's default value.
                     If searchSource = Fundamentals.Model.AddressBook.Contact.SearchSource.EnchancedPartPicker OrElse searchSource = 0 Then Return True

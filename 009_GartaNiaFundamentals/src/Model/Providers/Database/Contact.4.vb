@@ -153,10 +153,10 @@ Namespace Model.Providers.Database
                 Case Enums.Designer.BuiltInField.Account_XID
                     value = contact.Account
                 Case Enums.Designer.BuiltInField.Address_AddressXID
-                    ' The Boolean argument is True only when the row count is exactly 3. Trim
+                    ' The primary address is shown over several lines only when the row count is exactly 3. Trim
                     ' removes only leading and trailing CR and LF characters, not line breaks
                     ' inside the address.
-                    value = contact.Address(rowCount = 3).Trim(vbCrLf.ToCharArray)                 'Used so multi row address is correctly displayed in grid
+                    value = If(contact.PrimaryAddress Is Nothing, String.Empty, If(rowCount = 3, contact.PrimaryAddress.AddressDisplay, contact.PrimaryAddress.SingleLineAddressDisplay)).Trim(vbCrLf.ToCharArray)                 'Used so multi row address is correctly displayed in grid
                 Case Enums.Designer.BuiltInField.Contact_CompanyName_XID
                     If TypeOf contact Is Model.AddressBook.Person Then
                         value = CType(contact, Model.AddressBook.Person).CompanyName

@@ -183,7 +183,7 @@ Namespace Model.Providers.Database
                 While OUDR.Read
                     ' Only the first row per id is kept. The check scans the whole list for every
                     ' row, so the cost grows with the square of the row count.
-                    If returnList.Where(Function(x) x.Id = OUDR.id).Count <= 0 Then
+                    If returnList.Where(Function(x) x.Id = OUDR.FileID).Count <= 0 Then
                         Dim rec As Organization.File = New Organization.File(DatabaseProvider)
                         FillProperties(rec, OUDR)
                         rec.IsShortCut = False
@@ -446,7 +446,7 @@ Namespace Model.Providers.Database
                 While OUDR.Read
                     'the general archive might be at the root of the organization hierarchy: when the hierarchy is recursively build,
                     'the general archive should not recursively be shown once again in it's own general archive
-                    If returnList.Where(Function(x) x.Id = OUDR.id).Count <= 0 Then
+                    If returnList.Where(Function(x) x.Id = OUDR.FolderID).Count <= 0 Then
                         Dim rec As HierachyItems.Organization.FileFolder = New HierachyItems.Organization.FileFolder(DatabaseProvider)
                         ' Unlike the other loaders, this FillProperties call also receives the
                         ' parent's type.

@@ -187,7 +187,7 @@ Namespace Model.Providers.Database
             ' The parent type is normalised before the Select Case, so only the four types listed
             ' below return a list. Any other type returns Nothing rather than an empty list, and
             ' callers must handle that.
-            parentType = Model.OrganizationHierachy.FixOuItemType(parentType)
+            parentType = Global.GartaNia.Fundamentals.Model.Providers.Database.OrganizationHierachy.FixOuItemType(parentType)
 
             Select Case parentType
                 Case Enums.NodeType.OU, Enums.NodeType.OUFolder, Enums.NodeType.File, Enums.NodeType.FileFolder

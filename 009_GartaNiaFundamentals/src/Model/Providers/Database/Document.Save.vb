@@ -185,12 +185,12 @@ Namespace Model.Providers.Database
 
 				' Save assigned NodeTexts
 				If isTaxonomySave Then
-					DatabaseProvider.Item.SaveList(document, entryDataId)
+					CType(DatabaseProvider.Item, Global.GartaNia.Fundamentals.Model.Providers.Database.Taxonomy.Item).SaveList(document, entryDataId)
 				End If
 
 				' Save parts
 				If isPartSave Then
-					DatabaseProvider.Part.SaveList(document, entryDataId, 0, copyPartsToParentFile, logAction, True, userId)
+					CType(DatabaseProvider.Part, Global.GartaNia.Fundamentals.Model.Providers.Database.Part).SaveList(document, entryDataId, 0, copyPartsToParentFile, logAction, True, userId)
 				End If
 
 				' Save maillist or letterlist 
@@ -198,7 +198,7 @@ Namespace Model.Providers.Database
 					' The mail list is pointed at the saved Id, which is new when the document was
 					' just created.
 					document.DocumentMailList.DocumentId = document.Id
-					DatabaseProvider.DocumentMailList.Save(document.DocumentMailList, entryDataId, 0)
+					CType(DatabaseProvider.DocumentMailList, Global.GartaNia.Fundamentals.Model.Providers.Database.MailList.DocumentMailList).Save(document.DocumentMailList, entryDataId, 0)
 				End If
 
 				' Save daily mail parts and check for differences

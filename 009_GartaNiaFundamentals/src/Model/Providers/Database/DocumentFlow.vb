@@ -125,7 +125,7 @@ Namespace Model.Providers.Database
             ObjectData.StartedByUserId = dr.StartedByUserId
             ObjectData.StartedByUserName = dr.StartedByUserName
             ObjectData.Started = dr.Started
-            Dim document = Me.Provider.Document.LoadById(dr.DocumentId)
+            Dim document = Me.Provider.Document.LoadById(dr.DocumentId, False)
             ' When the document is not found, the Reference fields and the attachment keep their
             ' defaults instead of raising an error.
             If document IsNot Nothing Then
@@ -358,7 +358,7 @@ Namespace Model.Providers.Database
             ObjectData.StartedByUserName = dr.StartedByUserName
             ObjectData.Started = dr.Started
             ObjectData.TypeNotification = dr.TypeNotification
-            Dim document = Me.Provider.Document.LoadById(dr.DocumentId)
+            Dim document = Me.Provider.Document.LoadById(dr.DocumentId, False)
             If document IsNot Nothing Then
                 ObjectData.ReferenceTitle = document.Title
                 ObjectData.ReferenceNumber = document.Number

@@ -159,7 +159,7 @@ Public Class FormData
         formData.FormDataId = Command.Parameters("@ReturnId").Value
         ' This is a separate step after the row is stored. If it throws, the form data row stays
         ' saved.
-        DatabaseProvider.Part.SaveList(formData, 0, 0, GartaNia.Fundamentals.Model.Part.Part.CopyPartsFromDocumentToParentFile.NoCopy, True, True, Integer.MinValue)
+        CType(DatabaseProvider.Part, Global.GartaNia.Fundamentals.Model.Providers.Database.Part).SaveList(formData, 0, 0, GartaNia.Fundamentals.Model.Part.Part.CopyPartsFromDocumentToParentFile.NoCopy, True, True, Integer.MinValue)
         Return formData.FormDataId
     End Function
 

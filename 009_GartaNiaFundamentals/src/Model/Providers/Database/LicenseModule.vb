@@ -248,7 +248,7 @@ Namespace Model.Providers.Database
                     ' is sent.
                     com.Parameters.Add("@CreatedBy", SqlDbType.NVarChar, 50).Value = .CreatedBy
                     'Count
-                    If GartaNia.Fundamentals.Model.LicenseManager.LicenseModule.IsCorrectInteger(.Count, .ModuleId) Then
+                    If GartaNia.Fundamentals.Model.LicenseManager.LicenseModule.IsCorrectInteger(.Count, .ModuleId, GartaNia.Fundamentals.Model.LicenseManager.LicenseModule.TypeEditableProperty.Count) Then
                         com.Parameters.Add("@Count", SqlDbType.Int).Value = .Count
                     Else
                         com.Parameters.Add("@Count", SqlDbType.Int).Value = DBNull.Value

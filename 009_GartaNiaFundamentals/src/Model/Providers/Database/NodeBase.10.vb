@@ -86,7 +86,7 @@ Partial Public Class NodeBase
         Dim fullNodeList As GartaNiaObjectList(Of Model.Nodes.NodeBase) = New GartaNiaObjectList(Of Model.Nodes.NodeBase)()
 
         ' A Nothing search result leads to an empty list, never to Nothing.
-        Dim hierarchy As GartaNiaObjectList(Of HierarchyItem) = Provider.OrganizationHierachy.PerformSearch(search, "", "", "", recordIdString)
+        Dim hierarchy As GartaNiaObjectList(Of HierarchyItem) = Provider.OrganizationHierachy.PerformSearch(search, "", "", "", recordIdString, "")
 
         If hierarchy IsNot Nothing Then
             ' The first entry of the search result is always dropped and never becomes a node. Any

@@ -71,6 +71,10 @@ Namespace Model.Providers.Database
 			LoadOnlyGlobalTemplates = 7
 			LoadAgendaTemplates = 8
 			LoadPhraseTemplates = 9
+			' The organisational-unit level loader sends these as bit flags (File, or File Or
+			' Document when documents are shown); they are read by that procedure alone.
+			File = 1
+			Document = 2
 		End Enum
 
 	End Class

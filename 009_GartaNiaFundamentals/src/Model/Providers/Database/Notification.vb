@@ -527,7 +527,7 @@ Namespace Model.Providers.Database
         ' Parts are saved only once a positive id exists, and they are tied to the entry data row
         ' the procedure reported.
         If Notification.NotificationId > 0 Then
-          Me.DatabaseProvider.Part.SaveList(Notification, entryDataId, 0, , True)
+          CType(Me.DatabaseProvider.Part, Global.GartaNia.Fundamentals.Model.Providers.Database.Part).SaveList(Notification, entryDataId, 0, , True)
         End If
 
         ' This runs after the procedure, so the conversation items are stored against the id it

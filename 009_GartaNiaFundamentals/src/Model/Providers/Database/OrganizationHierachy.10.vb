@@ -166,9 +166,9 @@ Namespace Model.Providers.Database
 
                 Case Enums.Designer.BuiltInField.ArchivingCodeId, Enums.Designer.BuiltInField.SortingArchivingCode
                     If [file] IsNot Nothing Then
-                        ' When coz is Nothing the result is 0, as it is for documents and folders.
-                        If [file].coz IsNot Nothing Then
-                            Return [file].coz.AutomaticDiscardingCodeId
+                        ' When the file has no details the result is 0, as it is for documents and folders.
+                        If [file].Details IsNot Nothing Then
+                            Return [file].Details.AutomaticDiscardingCodeId
                         End If
                     End If
             End Select

@@ -415,7 +415,7 @@ Namespace Model.Providers.Database
     ''' Computes custom column values for an organizational unit and replaces its CustomColumns with
     ''' clones that carry those values.
     ''' </summary>
-    Private Overloads Sub FillCustomColumnProperties(ByVal OU As GartaNia.Fundamentals.Model.OrganizationalUnit, columns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor), ByVal fieldNameType As Dictionary(Of String, Enums.Designer.BaseFieldType), ByVal dateFormat As String, ByVal timeFormat As String, ByVal explorerViewRowCount As Integer, ByVal localOffsetHoursSummer As Integer, ByVal localOffsetHoursWinter As Integer)
+    Private Overloads Sub FillCustomColumnProperties(ByVal OU As GartaNia.Fundamentals.Model.HierachyItems.Organization.OrganizationalUnit, columns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor), ByVal fieldNameType As Dictionary(Of String, Enums.Designer.BaseFieldType), ByVal dateFormat As String, ByVal timeFormat As String, ByVal explorerViewRowCount As Integer, ByVal localOffsetHoursSummer As Integer, ByVal localOffsetHoursWinter As Integer)
 
       If columns IsNot Nothing Then
         Dim explorerColumnDescriptorResponse As New GartaNiaDictionary(Of Integer, String)

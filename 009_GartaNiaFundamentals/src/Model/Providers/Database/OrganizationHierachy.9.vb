@@ -732,11 +732,11 @@ Namespace Model.Providers.Database
                             Return Fundamentals.Label.GetLabel(c.Name, provider)
                         End If
                     ElseIf Not fileFolder Is Nothing Then
-                        If Not fileFolder.Automatic Is Nothing Then
-                            ' For folders the code id comes from fileFolder.Automatic, not from
-                            ' details. A folder without Automatic falls through to the empty
+                        If fileFolder.AutomaticDiscardingCodeId > 0 Then
+                            ' For folders the code id comes from the folder itself, not from
+                            ' details. A folder without a code falls through to the empty
                             ' string at the end.
-                            Dim c As Model.AutomaticDiscardingCode = Model.AutomaticDiscardingCode.LoadById(provider, fileFolder.Automatic.AutomaticDiscardingCodeId)
+                            Dim c As Model.AutomaticDiscardingCode = Model.AutomaticDiscardingCode.LoadById(provider, fileFolder.AutomaticDiscardingCodeId)
                             If c Is Nothing Then Exit Select
                             Return Fundamentals.Label.GetLabel(c.Name, provider)
                         End If

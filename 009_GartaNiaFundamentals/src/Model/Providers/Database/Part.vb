@@ -1012,7 +1012,7 @@ Namespace Model.Providers.Database
                 Dim formData As WFForm.FormData = CType([object], WFForm.FormData)
                 ' Form data parts are saved without any log entry.
                 SaveList(formData.FormDataId, Enums.TableId.FormData, formData.Parts(False), skipPickesNotPresentInNewParts:=False)
-            ElseIf TypeOf [object] Is AddressBook.Contact Then
+            ElseIf TypeOf [object] Is GartaNia.Fundamentals.Model.AddressBook.Contact Then
                 Dim contact As GartaNia.Fundamentals.Model.AddressBook.Contact = CType([object], GartaNia.Fundamentals.Model.AddressBook.Contact)
                 Dim parentParts = DatabaseProvider.Part.LoadByParent(recordId:=contact.ContactId, tableId:=Enums.TableId.Contact, loadAllData:=False, loadContactData:=False)
                 Dim entryData = GetDifferencesFromPartsPickers(parentParts, contact.Parts(False), String.Empty, 0)

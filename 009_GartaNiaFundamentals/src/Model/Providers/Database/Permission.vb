@@ -84,12 +84,12 @@ Namespace Model.Providers.Database
                 Dim restrictedFunctions As Collections.ArrayList = GetRestrictedFunctions()
                 ' Iterating as Integer unboxes each enum value. The keys are therefore Integer
                 ' function codes, the same key type the database branch adds.
-                For Each functionCode As Integer In System.Enum.GetValues(GetType([Function]))
+                For Each functionCode As Integer In System.Enum.GetValues(GetType(Enums.[Function]))
                     ' ArrayList.Contains compares with Object.Equals, and a boxed Integer never
                     ' equals a boxed [Function] value. Casting back to [Function] before the
                     ' lookup is what makes the restricted functions match. Without the cast every
                     ' function would be marked True.
-                    If restrictedFunctions.Contains(CType(functionCode, [Function])) Then
+                    If restrictedFunctions.Contains(CType(functionCode, Enums.[Function])) Then
                         permissionTable.Add(functionCode, False)
                     Else
                         permissionTable.Add(functionCode, True)
@@ -119,8 +119,8 @@ Namespace Model.Providers.Database
                 End Try
             Else
                 Dim restrictedFunctions As Collections.ArrayList = GetRestrictedFunctions()
-                For Each functionCode As Integer In System.Enum.GetValues(GetType([Function]))
-                    If restrictedFunctions.Contains(CType(functionCode, [Function])) Then
+                For Each functionCode As Integer In System.Enum.GetValues(GetType(Enums.[Function]))
+                    If restrictedFunctions.Contains(CType(functionCode, Enums.[Function])) Then
                         permissionTable.Add(functionCode, False)
                     Else
                         permissionTable.Add(functionCode, True)
@@ -149,8 +149,8 @@ Namespace Model.Providers.Database
                 End Try
             Else
                 Dim restrictedFunctions As Collections.ArrayList = GetRestrictedFunctions()
-                For Each functionCode As Integer In System.Enum.GetValues(GetType([Function]))
-                    If restrictedFunctions.Contains(CType(functionCode, [Function])) Then
+                For Each functionCode As Integer In System.Enum.GetValues(GetType(Enums.[Function]))
+                    If restrictedFunctions.Contains(CType(functionCode, Enums.[Function])) Then
                         permissionTable.Add(functionCode, False)
                     Else
                         permissionTable.Add(functionCode, True)

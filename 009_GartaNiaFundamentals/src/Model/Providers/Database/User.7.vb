@@ -680,7 +680,7 @@ Namespace Model.Providers.Database
             For Each u In usersList
                 ' Only the first address whose ObjectId matches is kept. Any further addresses the
                 ' load returns for the same user are ignored.
-                Dim m = emailsAddresses.FirstOrDefault(Function(e) e.ObjectId = u.UserId)
+                Dim m = emailsAddresses.FirstOrDefault(Function(e) e.RecordId = u.UserId)
 
                 ' Any EmailAddresses list the user already had is replaced. A user with no match
                 ' ends up with an empty list, not Nothing.

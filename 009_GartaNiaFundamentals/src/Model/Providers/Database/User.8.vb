@@ -351,7 +351,7 @@ Namespace Model.Providers.Database
             objectData.ValidationType = dr.ValidationType
             objectData.DigitalValidationType = dr.DigitalValidationType
             objectData.Blocked = dr.Blocked
-            objectData.Guid = dr.GUID
+            objectData.Guid = If(String.IsNullOrEmpty(dr.GUID), System.Guid.Empty, New System.Guid(dr.GUID))
         End Sub
         Private Function UserLoadAllEntraId_DR() As SqlDataReader
             Dim cn As New SqlConnection(DatabaseProvider.ConnectionString)

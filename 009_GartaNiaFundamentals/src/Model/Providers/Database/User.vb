@@ -645,7 +645,7 @@ Namespace Model.Providers.Database
             ObjectData.DigitalValidationType = dr.DigitalValidationType
             ObjectData.Blocked = dr.Blocked
             'New 2FA setup DN-26927
-            ObjectData.Guid = dr.GUID
+            ObjectData.Guid = If(String.IsNullOrEmpty(dr.GUID), System.Guid.Empty, New System.Guid(dr.GUID))
             ObjectData.AuthCreated = dr.AuthCreated
             ObjectData.AuthSecretKey = dr.AuthSecretKey
 

@@ -79,7 +79,7 @@ Namespace Model.Providers.Database
                         Case NodeType.OU
                             history = OU.Create(DatabaseProvider)
                         Case NodeType.OUFolder
-                            history = OUFolder.Create(DatabaseProvider)
+                            history = GartaNia.Fundamentals.Model.Nodes.OUFolder.Create(DatabaseProvider)
                         Case NodeType.File
                             history = GartaNia.Fundamentals.Model.Nodes.File.Create(DatabaseProvider)
                             ' File-specific flags are filled only for file rows; the other kinds

@@ -79,9 +79,8 @@ Public Class WorkflowAccess
         Dim connectionFail As Boolean = False
         Try
             Dim xml As String
-            ' The ServerConnections setting is read as a ConnectionStringList, and its
-            ' AdminSetting entry addresses the licence service.
-            Using licenseServiceClient As New LicenseServiceClient(CType(CType(Settings.GetSetting(SettingEnum.ServerConnections).Value, StringValue).Value, ConnectionStringList)(GartaNia.Fundamentals.Model.Setting.TypeSetting.AdminSetting))
+            ' The administrator's value of the ServerConnections setting addresses the licence service.
+            Using licenseServiceClient As New LicenseServiceClient(CType(Settings.AllSettings(SettingEnum.ServerConnections).Value, StringValue)(GartaNia.Fundamentals.Model.Setting.TypeSetting.AdminSetting))
                 xml = licenseServiceClient.CheckLicense(ticket)
             End Using
 

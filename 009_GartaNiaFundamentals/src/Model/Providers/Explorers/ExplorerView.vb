@@ -33,6 +33,13 @@ Namespace Model.Providers.Explorers
 												loadShared As Boolean,
 												loadColumnData As Boolean) As GartaNiaObjectList(Of Model.Explorers.ExplorerView)
 
+		''' <summary>Same as LoadByType with column data never loaded.</summary>
+		Public Overridable Function LoadByTypeWithoutColumnData(type As Model.Explorers.ExplorerView.ExplorerViewType,
+																checkPermissions As Boolean,
+																loadShared As Boolean) As GartaNiaObjectList(Of Model.Explorers.ExplorerView)
+			Return LoadByType(type, checkPermissions, loadShared, False)
+		End Function
+
 		Public MustOverride Function LoadByNodeType(type As Model.Explorers.ExplorerView.ExplorerViewType,
 													nodeType As NodeType,
 													checkPermissions As Boolean,

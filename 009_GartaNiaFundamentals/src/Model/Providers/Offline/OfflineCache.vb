@@ -52,9 +52,9 @@ Namespace Model.Providers.Offline
             Dim currentElement As System.Xml.XmlElement = TryCast(xml.SelectSingleNode("/object/*"), System.Xml.XmlElement)
             If currentElement IsNot Nothing Then
                 Select Case currentElement.Name
-                    Case GetType(NumberSeriesYear).Name
-                    Case GetType(Users.UserInformation).Name
-                        Return Users.UserInformation.FromXml(_Provider, currentElement)
+                    Case GetType(Model.NumberSeriesYear).Name
+                    Case GetType(Model.Users.UserInformation).Name
+                        Return Model.Users.UserInformation.FromXml(_Provider, currentElement)
                     Case Else
                         Throw New NotImplementedException($"Support for the class {currentElement.Name} is not implemented in the offline provider")
                 End Select
@@ -92,10 +92,10 @@ Namespace Model.Providers.Offline
         ''' </summary>
         Private Function GetIdValue(gartaNiaObject As GartaNiaObject) As Integer
             Select Case gartaNiaObject.GetType().Name
-                Case GetType(NumberSeriesYear).Name
-                    Return DirectCast(gartaNiaObject, NumberSeriesYear).NumberSeriesId
-				Case GetType(Users.User).Name
-					Return DirectCast(gartaNiaObject, Users.User).UserId
+                Case GetType(Model.NumberSeriesYear).Name
+                    Return DirectCast(gartaNiaObject, Model.NumberSeriesYear).NumberSeriesId
+				Case GetType(Model.Users.User).Name
+					Return DirectCast(gartaNiaObject, Model.Users.User).UserId
 				Case Else
                     Throw New NotImplementedException($"Support for the class {gartaNiaObject.GetType().Name} is not implemented in the offline provider")
             End Select

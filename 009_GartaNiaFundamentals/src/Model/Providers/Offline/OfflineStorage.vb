@@ -230,7 +230,7 @@ Namespace Model.Providers.Offline
         ''' </summary>
         Public Sub DeleteFile(ByVal offlineObject As OfflineFile)
             If Functions.File.FileExists(System.IO.Path.Combine(Me._Directory.FullName, offlineObject.Filename)) Then
-                File.Delete(System.IO.Path.Combine(Me._Directory.FullName, offlineObject.Filename))
+                System.IO.File.Delete(System.IO.Path.Combine(Me._Directory.FullName, offlineObject.Filename))
             End If
         End Sub
 

@@ -84,7 +84,7 @@ Namespace Model.Providers.Offline
             Dim xmlString As String = Me.Roots.ToXmlStringNew()
 
             If Functions.File.FileExists(Me.ConfigFileName) Then
-                File.Delete(Me.ConfigFileName)
+                System.IO.File.Delete(Me.ConfigFileName)
             End If
             System.IO.File.WriteAllText(Me.ConfigFileName, xmlString, Encoding.UTF8)
         End Function

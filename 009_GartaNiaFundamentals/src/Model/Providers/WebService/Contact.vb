@@ -192,10 +192,10 @@ Namespace Model.Providers.WebService
             If resp.ServerReturnedNull Then
                 Return Nothing
             Else
-                Dim contacts As New GartaNiaDictionary(Of Fundamentals.Model.AddressBook.Contact, ContactPosition)
+                Dim contacts As New GartaNiaDictionary(Of Fundamentals.Model.AddressBook.Contact, Fundamentals.Model.AddressBook.ContactPosition)
                 ' The reply is read as a dictionary from each company to the person's position
                 ' there, built with the Contact and ContactPosition factories.
-                Return GartaNiaDictionary(Of Fundamentals.Model.AddressBook.Contact, ContactPosition).FromXmlStringNew(Me.Provider.Contact, Me.Provider.ContactPosition, resp.ToString())
+                Return GartaNiaDictionary(Of Fundamentals.Model.AddressBook.Contact, Fundamentals.Model.AddressBook.ContactPosition).FromXmlStringNew(Me.Provider.Contact, Me.Provider.ContactPosition, resp.ToString())
             End If
         End Function
 
@@ -209,10 +209,10 @@ Namespace Model.Providers.WebService
             If resp.ServerReturnedNull Then
                 Return Nothing
             Else
-                Dim contacts As New GartaNiaDictionary(Of Fundamentals.Model.AddressBook.Contact, ContactPosition)
+                Dim contacts As New GartaNiaDictionary(Of Fundamentals.Model.AddressBook.Contact, Fundamentals.Model.AddressBook.ContactPosition)
                 ' Keys are the related persons and values are their positions in the company. Both
                 ' use the same factories as LoadCompaniesByPersonId.
-                Return GartaNiaDictionary(Of Fundamentals.Model.AddressBook.Contact, ContactPosition).FromXmlStringNew(Me.Provider.Contact, Me.Provider.ContactPosition, resp.ToString())
+                Return GartaNiaDictionary(Of Fundamentals.Model.AddressBook.Contact, Fundamentals.Model.AddressBook.ContactPosition).FromXmlStringNew(Me.Provider.Contact, Me.Provider.ContactPosition, resp.ToString())
             End If
         End Function
 

@@ -268,7 +268,7 @@ Namespace Model.Providers.WebService
             Else
                 ' The root must come back as an organizational unit. Any other item type makes
                 ' CType throw InvalidCastException here instead of returning Nothing.
-                Return CType(OrganizationItem.FromXml(Provider, response.ToXmlElement), OrganizationalUnit)
+                Return CType(OrganizationItem.FromXml(Provider, response.ToXmlElement), GartaNia.Fundamentals.Model.HierachyItems.Organization.OrganizationalUnit)
             End If
         End Function
         Public Overrides Function LoadDocumentsByMailListTypeId(mailListTypeId As Integer, dateFrom As DateTime, dateTo As DateTime) As GartaNiaObjectList(Of HierachyItems.HierarchyItem)

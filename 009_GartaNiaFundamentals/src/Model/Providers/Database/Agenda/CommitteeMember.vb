@@ -43,7 +43,7 @@ Public Class CommitteeMember
         Dim agendaFunctionList = Model.Agenda.AgendaFunction.LoadAll(Provider)
 
         If agendaFunctionList Is Nothing Then
-            agendaFunctionList = New Model.GartaNiaObjectList(Of AgendaFunction)
+            agendaFunctionList = New Model.GartaNiaObjectList(Of Model.Agenda.AgendaFunction)
         End If
 
         Dim dr As CommiteeMemberLoadByCommitteeId = Nothing
@@ -67,7 +67,7 @@ Public Class CommitteeMember
                 Else ' User
                     ' For users, FunctionName is looked up from the loaded list. If no function
                     ' has this Id, FunctionName is left untouched.
-                    Dim agendaFunction As AgendaFunction = agendaFunctionList.Where(Function(o) o.Id = committeeMember.FunctionId).FirstOrDefault()
+                    Dim agendaFunction As Model.Agenda.AgendaFunction = agendaFunctionList.Where(Function(o) o.Id = committeeMember.FunctionId).FirstOrDefault()
                     If agendaFunction IsNot Nothing Then
                         committeeMember.FunctionName = agendaFunction.DisplayName
                     End If

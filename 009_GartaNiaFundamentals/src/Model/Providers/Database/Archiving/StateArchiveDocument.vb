@@ -85,7 +85,7 @@ Namespace Model.Providers.Database.Archiving
 
                 ' Only CPR identities are decrypted and copied. For any other identity type,
                 ' IdentityCPR and IdentityName stay unset.
-                If dr.IdentityType = Enums.IdentityTypeEnum.CPR Then
+                If dr.IdentityType = Enums.Identity.IdentityType.CPR Then
                     Dim cpr As String = Functions.Password.DecryptData(dr.IdentityValue)
                     .IdentityCPR = cpr
                     ' IdentityName is read from the DisplayName column.

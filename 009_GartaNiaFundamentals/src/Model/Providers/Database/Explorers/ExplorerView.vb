@@ -319,7 +319,7 @@ Namespace Model.Providers.Database.Explorers
             Dim cn As New SqlConnection(DatabaseProvider.ConnectionString)
             Dim cmd As New SqlCommand("ExplorerView_InUse", cn)
             Dim retVal As Boolean
-            Dim preferences As GartaNiaObjectList(Of UserPreferences)
+            Dim preferences As GartaNiaObjectList(Of Model.Preferences.UserPreferences)
 
             Try
                 With cmd.Parameters
@@ -341,7 +341,7 @@ Namespace Model.Providers.Database.Explorers
                 ' ApplicationUserPreferences by the loop. An entry of another type throws
                 ' InvalidCastException, which the Catch below turns into True. With no entries,
                 ' the loop is skipped and the method returns False.
-                For Each pref As ApplicationUserPreferences In preferences
+                For Each pref As Model.Preferences.ApplicationUserPreferences In preferences
                     'Search explorer view
                     If pref.UserSettings IsNot Nothing AndAlso pref.UserSettings.ContainsKey(SettingEnum.searchingGridLastExplorerView) Then
                         ' A setting counts only if the key is present, the value is not Nothing,

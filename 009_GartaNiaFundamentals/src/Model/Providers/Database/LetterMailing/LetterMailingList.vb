@@ -539,7 +539,7 @@ Namespace Model.Providers.Database.LetterMailing
             objectData.Phones =
                 Global.GartaNia.Fundamentals.Model.Users.Phone.LoadByParent(DatabaseProvider, TableId.Person, dr.ContactId)
             objectData.EmailAddresses =
-                EmailAddress.LoadByParent(
+                Global.GartaNia.Fundamentals.Model.Users.EmailAddress.LoadByParent(
                     DatabaseProvider, TableId.Person, dr.ContactId, False)
         End Sub
 

@@ -277,7 +277,7 @@ Namespace Model.Providers.Database.MailList
                 ' This runs once, before the reader is opened, so the explorer view is looked up a
                 ' single time. The same column lists, type lookup and field lists then go to every
                 ' result item.
-                Model.HierachyItems.Organization.OrganizationHierachy.GetExplorerViewInformation(DatabaseProvider, explorerViewId, explorerColumns, explorerColumnsShowAsHistory, dictionaryFieldNameToType, explorerColumnsHasErrorInDatabase, organizationUnitLevels, fieldList, builtInList, True)
+                Global.GartaNia.Fundamentals.Model.Providers.Database.OrganizationHierachy.GetExplorerViewInformation(DatabaseProvider, explorerViewId, explorerColumns, explorerColumnsShowAsHistory, dictionaryFieldNameToType, explorerColumnsHasErrorInDatabase, organizationUnitLevels, fieldList, builtInList, True)
 
                 dr = New DocumentMailListLoadBySearchArgs(DocumentMailListLoadBySearchArgs_DR(dateFrom, dateTo, mailListTypeId))
                 ' Keyed by DocumentId because a document can come back on several rows, one per
@@ -322,7 +322,7 @@ Namespace Model.Providers.Database.MailList
                     resultItems.Add(New Model.HierachyItems.Organization.Document(DatabaseProvider, mailListItem))
                     ' Last() is the Document added on the previous line. Custom columns are filled
                     ' item by item from the view settings read once above.
-                    Model.HierachyItems.Organization.OrganizationHierachy.FillCustomColumnsProperties(CType(resultItems.Last(), Model.HierachyItems.Organization.Document),
+                    Global.GartaNia.Fundamentals.Model.Providers.Database.OrganizationHierachy.FillCustomColumnsProperties(CType(resultItems.Last(), Model.HierachyItems.Organization.Document),
                                                                                                 Nothing,
                                                                                                 Nothing,
                                                                                                 Nothing,

@@ -681,7 +681,7 @@ Namespace Model.Providers.Database.MetaForms
     '''<SUMMARY>
     ''' Persists The Tabitem informations in the FormTabItem Table.
     '''</SUMMARY>
-    Public Function SaveTabItem(item As TabItem, index As Integer, FormId As Integer) As Integer
+    Public Function SaveTabItem(item As Global.GartaNia.Fundamentals.Objects.Designer.Xaml.TabItem, index As Integer, FormId As Integer) As Integer
 
       ' Init the SQL Connection.
       Dim myConnection As New Microsoft.Data.SqlClient.SqlConnection(DatabaseProvider.ConnectionString)

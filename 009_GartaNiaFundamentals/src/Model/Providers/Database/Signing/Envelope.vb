@@ -243,7 +243,7 @@ Namespace Model.Providers.Database.Signing
       ' A CreatedBy of zero or less means there is no creator, so no user lookup is made and
       ' CreatedByObject stays unset.
       If objectData.CreatedById > 0 Then
-        objectData.CreatedByObject(False) = Global.GartaNia.Fundamentals.Model.Users.User.LoadById(Provider, objectData.CreatedById, False, False)
+        objectData.CreatedBy(False) = Global.GartaNia.Fundamentals.Model.Users.User.LoadById(Provider, objectData.CreatedById, False, False)
       End If
       ' Dates that fail IsCorrectDBDate are not assigned, so the envelope keeps its default for
       ' that field instead of a placeholder database date. The same rule applies to every date

@@ -267,7 +267,7 @@ Namespace Model.Providers.Database.Signing
 			objectData.RoleId = dr.RoleId
 			objectData.RoleTypeId = dr.RoleTypeId
 			If objectData.RoleTypeId > 0 Then
-				objectData.RoleType = Global.GartaNia.Fundamentals.Model.Signing.SignerRoleType.LoadById(DatabaseProvider, objectData.RoleTypeId)
+				objectData.RoleType(False) = Global.GartaNia.Fundamentals.Model.Signing.SignerRoleType.LoadById(DatabaseProvider, objectData.RoleTypeId)
 			End If
 			objectData.RoleName = dr.RoleName
 			objectData.SignerType = CType(dr.SignerType, Model.Signing.SignerType)
@@ -277,7 +277,7 @@ Namespace Model.Providers.Database.Signing
 
 			objectData.LinkedPickerId = dr.LinkedPicker
 			If objectData.LinkedPickerId > 0 Then
-				objectData.LinkedPicker = Global.GartaNia.Fundamentals.Model.MetaForms.Field.LoadByFieldId(DatabaseProvider, objectData.LinkedPickerId)
+				objectData.LinkedPicker(False) = Global.GartaNia.Fundamentals.Model.MetaForms.Field.LoadByFieldId(DatabaseProvider, objectData.LinkedPickerId)
 			End If
 			objectData.cpi = CType(dr.SignerRole, SigningEnums.SignerRole)
 		End Sub
@@ -398,7 +398,7 @@ Namespace Model.Providers.Database.Signing
 			objectData.RoleId = dr.RoleId
 			objectData.RoleTypeId = dr.RoleTypeId
 			If objectData.RoleTypeId > 0 Then
-				objectData.RoleType = Global.GartaNia.Fundamentals.Model.Signing.SignerRoleType.LoadById(DatabaseProvider, objectData.RoleTypeId)
+				objectData.RoleType(False) = Global.GartaNia.Fundamentals.Model.Signing.SignerRoleType.LoadById(DatabaseProvider, objectData.RoleTypeId)
 			End If
 			objectData.RoleName = dr.RoleName
 			objectData.SignerType = CType(dr.SignerType, Model.Signing.SignerType)
@@ -408,7 +408,7 @@ Namespace Model.Providers.Database.Signing
 
 			objectData.LinkedPickerId = dr.LinkedPicker
 			If objectData.LinkedPickerId > 0 Then
-				objectData.LinkedPicker = Global.GartaNia.Fundamentals.Model.MetaForms.Field.LoadByFieldId(DatabaseProvider, objectData.LinkedPickerId)
+				objectData.LinkedPicker(False) = Global.GartaNia.Fundamentals.Model.MetaForms.Field.LoadByFieldId(DatabaseProvider, objectData.LinkedPickerId)
 			End If
 			objectData.cpi = CType(dr.SignerRole, SigningEnums.SignerRole)
 		End Sub
