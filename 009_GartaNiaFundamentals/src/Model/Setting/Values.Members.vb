@@ -17,6 +17,16 @@ Namespace Model.Setting
         Private Const SETTINGID_COPY_PARTS_TO_PARENT_User As SettingEnum = CType(427, SettingEnum)
         Private Const SETTINGID_COPY_PARTS_TO_PARENT_UserGroup As SettingEnum = CType(428, SettingEnum)
 
+        ' The settings that Values.5 reads under these names, matched by the getter each one serves:
+        ' the TeamViewer start parameter, the three document title templates, the send-to text and
+        ' the default template design.
+        Private Const TEAMVIEWER_LINK As SettingEnum = SettingEnum.StartNetviewerCommandParameter
+        Private Const TEMPLATE_HTML76803_DOCDEFTITLE As SettingEnum = SettingEnum.Document_Title_ViewDraft
+        Private Const TEMPLATE_HTML76804_DOCDEFTITLEPUB As SettingEnum = SettingEnum.Document_Title_ViewPublished
+        Private Const TEMPLATE_HTML76805_DOCDEFTITLEDRAFT As SettingEnum = SettingEnum.Document_Title_Edit
+        Private Const DOCUMENTS_SEND_TO_DOCUMETNTS As SettingEnum = SettingEnum.Document_SendToDocumetnts
+        Private Const SEARCH_TELLERA_MAXRECORDCOUNTDISPLAY As SettingEnum = SettingEnum.DefaultTemplateDesign
+
         ''' <summary>
         ''' The value of the setting from the loaded settings (Settings.AllSettings); Nothing when
         ''' the setting is obsolete.

@@ -773,9 +773,6 @@ Namespace Fundamentals.Model.Setting
         LastEditedLocalTime = 825
         PublishedLocalTime = 826
         MRUonOUFilePage = 827
-        CVR_API_URL = 828
-        CVR_API_USER_NAME = 829
-        CVR_API_PASSWORD = 830
         GeneralExplorerGridGridOrCustom = 831
         GetHomeDirList = 832
         HomeDirectoryPattern = 833
@@ -2662,10 +2659,13 @@ Namespace Fundamentals.Model.Setting
         ABQuickSearchuseFuzzySearchNew = 2714
         OrganizationSort = 2715
         SigningLanguageId = 2716
-        SigningAPIUrl = 2717
         SigningInstallationId = 2718
         SigningAPIKey = 2719
         UserVariable_WorkflowVersion = 2720
+        CVR_API_USER_NAME = CVR_User_Name
+        CVR_API_URL = CVR_REST_API_URL
+        CVR_API_PASSWORD = CVR_Password
+        SigningAPIUrl = ElectronicSigning_Signing_API
     End Enum
 
 End Namespace

@@ -415,7 +415,7 @@ Partial Public Class OrganizationHierachy
             ' Path is not assigned here.
             If .FileId > 0 Then
                 .Path = String.Empty
-                Dim Path As GartaNiaObjectList(Of PathElement) = PathElement.GetPath(DatabaseProvider, .Id, NodeType.Document)
+                Dim Path As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.PathElement) = GartaNia.Fundamentals.Model.PathElement.GetPath(DatabaseProvider, .Id, NodeType.Document)
                 If Path IsNot Nothing AndAlso Path.Count > 0 Then
                     For i = 0 To Path.Count - 1
                         Dim pathItem As GartaNia.Fundamentals.Model.PathElement = Path(i)

@@ -460,7 +460,7 @@ Namespace Model.Providers.Database
             Try
                 dr = New OrganizationHierachy_LoadTemplatesByParent(OrganizationHierachy_LoadTemplatesByParent_DR(parentId, parentType, loadOnlyPublishedTemplates, loadOnlyDocx))
                 While dr.Read
-                    Dim i As New GartaNia.Fundamentals.Model.Document(DatabaseProvider)
+                    Dim i As New HierachyItems.Organization.Document(DatabaseProvider)
                     FillProperties(i, dr)
                     ' FillProperties for this reader never sets IsShortCut, so it is set here for
                     ' every row.

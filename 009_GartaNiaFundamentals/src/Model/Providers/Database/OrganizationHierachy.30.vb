@@ -858,7 +858,7 @@ Namespace Model.Providers.Database
       ''' DocumentDirection member comes through unchanged, so a Select Case over this property may
       ''' see a value that none of its cases name.
       ''' </summary>
-      Public ReadOnly Property DocumentDirection As DocumentDirection
+      Public ReadOnly Property DocumentDirection As Enums.DocumentDirection
         Get
           Return CType(GartaNiaDB.GetInteger(_DocumentDirection), Enums.DocumentDirection)
         End Get

@@ -94,7 +94,7 @@ Namespace Model.Providers.Database
 									' Every loaded meta field is attached to every column, not
 									' only to the column naming it; the Id check keeps repeated
 									' loads from adding it twice.
-									If column.CutomFields.Where(Function(x) x.Id = metaField.Id).Count = 0 Then
+									If column.CutomFields.Where(Function(x) x.FieldId = metaField.FieldId).Count = 0 Then
 										column.CutomFields.Add(metaField)
 									End If
 								Next

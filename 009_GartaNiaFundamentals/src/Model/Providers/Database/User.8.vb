@@ -20,7 +20,7 @@ Namespace Model.Providers.Database
             For Each user In usersList
                 ' Only the first Business address found for each user is kept. Any others of that
                 ' type are ignored.
-                Dim adr = addresses.FirstOrDefault(Function(a) a.RecordId = user.UserId And a.Index = FundamentalsEnums.AddressType.Business)
+                Dim adr = addresses.FirstOrDefault(Function(a) a.RecordId = user.UserId And (a.AddressType IsNot Nothing AndAlso a.AddressType.OutlookType = Model.AddressBook.AddressType.OutlookAddressType.Business))
                 ' The list is always replaced, so earlier entries are discarded. A user with no
                 ' Business address ends up with an empty list, not Nothing.
                 user.Addresses = New GartaNiaObjectList(Of Model.Users.Address)
@@ -36,7 +36,7 @@ Namespace Model.Providers.Database
             For Each user In usersList
                 ' Only the first Business phone for each user is kept, and the Phones list is
                 ' replaced even when none is found.
-                Dim phone = phones.FirstOrDefault(Function(a) a.RecordId = user.UserId And a.Index = FundamentalsEnums.PhoneType.Business)
+                Dim phone = phones.FirstOrDefault(Function(a) a.RecordId = user.UserId And (a.PhoneType IsNot Nothing AndAlso a.PhoneType.OutlookType = Model.AddressBook.PhoneType.OutlookPhoneType.Business))
                 user.Phones = New GartaNiaObjectList(Of Model.Users.Phone)
                 If phone IsNot Nothing Then
                     user.Phones.Add(phone)
@@ -54,7 +54,7 @@ Namespace Model.Providers.Database
             Dim addresses As GartaNiaObjectList(Of Model.Users.Address) = Me.Provider.Address.LoadByIdList(delimitedListOfUserIds, FundamentalsEnums.TableId.Users)
             Dim phones As GartaNiaObjectList(Of Model.Users.Phone) = Me.Provider.Phone.LoadByIdList(delimitedListOfUserIds, FundamentalsEnums.TableId.Users)
             For Each user In usersList
-                Dim email = emails.FirstOrDefault(Function(a) a.RecordId = user.UserId And a.Index = FundamentalsEnums.EmailAddressType.Business)
+                Dim email = emails.FirstOrDefault(Function(a) a.RecordId = user.UserId And (a.EmailAddressType IsNot Nothing AndAlso a.EmailAddressType.OutlookType = Model.AddressBook.EmailAddressType.OutlookEmailAddressType.Business))
                 ' Users with no Business e-mail get an empty list. Anything they held before is
                 ' dropped.
                 user.EmailAddresses = New GartaNiaObjectList(Of Model.Users.EmailAddress)
@@ -62,13 +62,13 @@ Namespace Model.Providers.Database
                     user.EmailAddresses.Add(email)
                 End If
 
-                Dim adr = addresses.FirstOrDefault(Function(a) a.RecordId = user.UserId And a.Index = FundamentalsEnums.AddressType.Business)
+                Dim adr = addresses.FirstOrDefault(Function(a) a.RecordId = user.UserId And (a.AddressType IsNot Nothing AndAlso a.AddressType.OutlookType = Model.AddressBook.AddressType.OutlookAddressType.Business))
                 user.Addresses = New GartaNiaObjectList(Of Model.Users.Address)
                 If adr IsNot Nothing Then
                     user.Addresses.Add(adr)
                 End If
 
-                Dim phone = phones.FirstOrDefault(Function(a) a.RecordId = user.UserId And a.Index = FundamentalsEnums.PhoneType.Business)
+                Dim phone = phones.FirstOrDefault(Function(a) a.RecordId = user.UserId And (a.PhoneType IsNot Nothing AndAlso a.PhoneType.OutlookType = Model.AddressBook.PhoneType.OutlookPhoneType.Business))
                 user.Phones = New GartaNiaObjectList(Of Model.Users.Phone)
                 If phone IsNot Nothing Then
                     user.Phones.Add(phone)
