@@ -1959,15 +1959,15 @@ Public Class EnumValueToLabel
     ''' </summary>
     Public Shared Function EnumValueToString(ByVal responseType As Enums.DocumentFlowResponseType) As String
         Select Case responseType
-            Case Global.GartaNia.Fundamentals.Enums.DocumentFlowResponseType.NotSet
+            Case Global.GartaNia.Fundamentals.Enums.DocumentFlowResponseType.Unknown
                 Return Label.GetLabel("@general_notsetvalue")
-            Case Global.GartaNia.Fundamentals.Enums.DocumentFlowResponseType.PositiveNotStopWorkflow
+            Case Global.GartaNia.Fundamentals.Enums.DocumentFlowResponseType.Positive
                 Return Label.GetLabel("@General_Positive")
-            Case Global.GartaNia.Fundamentals.Enums.DocumentFlowResponseType.PositiveStopWorkflow
+            Case Global.GartaNia.Fundamentals.Enums.DocumentFlowResponseType.PositiveStopFlow
                 Return Label.GetLabel("@Workflow_PositiveAndStopWorkflow")
-            Case Global.GartaNia.Fundamentals.Enums.DocumentFlowResponseType.NegativeNotStopWorkflow
+            Case Global.GartaNia.Fundamentals.Enums.DocumentFlowResponseType.Negative
                 Return Label.GetLabel("@General_Negative")
-            Case Global.GartaNia.Fundamentals.Enums.DocumentFlowResponseType.NegativeStopWorkflow
+            Case Global.GartaNia.Fundamentals.Enums.DocumentFlowResponseType.NegativeStopFlow
                 Return Label.GetLabel("@Workflow_NegativeAndStopWorkflow")
         End Select
     End Function

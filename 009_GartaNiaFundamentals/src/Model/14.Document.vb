@@ -459,9 +459,9 @@ Namespace Model
 			Else
 				Dim defaultStatus As DocumentStatus = Nothing
 				If createType = CreateDocumentType.Draft Then
-					defaultStatus = DocumentStatus.LoadByUniqueStatus(provider, DocumentStatusProperty.Default_FOR_DRAFT)
+					defaultStatus = DocumentStatus.LoadByUniqueStatus(provider, Enums.DocumentStatusProperty.Default_FOR_DRAFT)
 				ElseIf createType = CreateDocumentType.Publish Then
-					defaultStatus = DocumentStatus.LoadByUniqueStatus(provider, DocumentStatusProperty.Default_FOR_PUBLISH)
+					defaultStatus = DocumentStatus.LoadByUniqueStatus(provider, Enums.DocumentStatusProperty.Default_FOR_PUBLISH)
 				End If
 				If defaultStatus IsNot Nothing Then
 					document.Status = defaultStatus.DocumentStatusId

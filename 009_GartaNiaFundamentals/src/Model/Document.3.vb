@@ -556,12 +556,12 @@ Partial Public Class Document
     Public Property LetterMailingListId As Integer
     Public ReadOnly Property IsLetterMergeDocument As Boolean
         Get
-            Return Me.Type = DocumentType.Merge AndAlso Document.IsLetterMergeDocumentExtension(Me.Extension)
+            Return Me.Type = Enums.DocumentType.Merge AndAlso Document.IsLetterMergeDocumentExtension(Me.Extension)
         End Get
     End Property
     Public ReadOnly Property IsLetterMergeSource As Boolean
         Get
-            If Me.Type = DocumentType.Merge OrElse Me.Type = DocumentType.MergeTemplate Then
+            If Me.Type = Enums.DocumentType.Merge OrElse Me.Type = Enums.DocumentType.MergeTemplate Then
 
                 ' Only merge documents or merge templates placed directly under a section or
                 ' folder section can be letter merge sources.

@@ -49,7 +49,7 @@ Namespace Model
             document.Deleted = False
             document.Name = document.Name
             document.Extension = document.Extension
-            document.Type = DocumentType.Native
+            document.Type = Enums.DocumentType.Native
             document.TemplateId = 0
             document.CheckOutToId = CLng(0)
             document.Number = ""
@@ -432,7 +432,7 @@ Namespace Model
 
             ' Only Office documents get a thumbnail. The call returns before the thumbnail exists,
             ' and failures inside the worker are not reported to this caller.
-            If document IsNot Nothing AndAlso document.Type = DocumentType.Office Then
+            If document IsNot Nothing AndAlso document.Type = Enums.DocumentType.Office Then
                 Dim d As New System.ComponentModel.BackgroundWorker()
                 Dim worker As New System.ComponentModel.BackgroundWorker()
                 AddHandler worker.DoWork, AddressOf GenerateThumbnail_DoWork

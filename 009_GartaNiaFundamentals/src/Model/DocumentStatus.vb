@@ -238,7 +238,7 @@ Namespace Model
 
     Public ReadOnly Property NativeStatusString As String
       Get
-        Return _NativeStatus.EnumValueToString
+        Return EnumValueToLabel.EnumValueToString(_NativeStatus)
       End Get
     End Property
 

@@ -22,6 +22,9 @@ Namespace Model
 <GartaNia.Fundamentals.Model.Basic.Attribute.Analized>
 Public Class DocumentVersion
    Inherits GartaNiaObject 
+
+    ' The template the version was made from; Nothing where the version carries none.
+    Public Property Template As Document
 #Region " Declarations "
 #Region " Properties "
 

@@ -46,6 +46,13 @@ Namespace Model
     End Property
 
     ' Each subject should have it's own unique name
+    ' The subject's text, as the search filter's summary lists it.
+    Public ReadOnly Property cpj As String
+      Get
+        Return Subject
+      End Get
+    End Property
+
     Public Property Subject() As String
       Get
         Return Me._Subject

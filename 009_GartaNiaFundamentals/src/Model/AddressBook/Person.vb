@@ -28,6 +28,25 @@ Namespace Model.AddressBook
         Public Property Position As String
         Public Property CPR As String
         Public Property CPRAccepted As Boolean
+
+        ''' <summary>
+        ''' Looks the person number up in the CPR register through CPRIntegration, at the address
+        ''' and with the login of the CPR integration settings. Nothing when no address is set or
+        ''' the register knows no such person.
+        ''' </summary>
+        Public Shared Function SearchByCPRService(ByVal provider As Provider, ByVal cpr As String, ByVal contactList As GartaNiaObjectList(Of Contact)) As Person
+            Dim url = AdminSettingText(Model.Setting.SettingEnum.General_CVRServiceURL)
+            If String.IsNullOrEmpty(url) Then Return Nothing
+            Dim found = CPRIntegration.CPRMethod.LoadContactByCPR(url, AdminSettingText(Model.Setting.SettingEnum.General_CVRServiceLogin), AdminSettingText(Model.Setting.SettingEnum.General_CVRServicePassword), cpr)
+            If found Is Nothing OrElse found.IsEmpty Then Return Nothing
+            Dim person As New Person(provider) With {.FirstName = found.FirstName, .LastName = found.LastName, .CPR = cpr}
+            Return person
+        End Function
+
+        Private Shared Function AdminSettingText(ByVal setting As Model.Setting.SettingEnum) As String
+            Dim value = TryCast(Model.Settings.AllSettings(setting).Value, Model.Setting.StringValue)
+            Return If(value Is Nothing, String.Empty, value(Model.Setting.TypeSetting.AdminSetting))
+        End Function
         Public Property ValidationType As Integer
         Public Property DigitalValidationType As Integer
         ''' <summary>

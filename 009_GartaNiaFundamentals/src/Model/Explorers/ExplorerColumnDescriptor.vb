@@ -228,6 +228,13 @@ Namespace Model.Explorers
         ''' </summary>
         Public Property FieldType As BaseFieldType = -1
 
+        ' "Field" for a column that shows a field (one whose FieldType is set).
+        Public ReadOnly Property Type As String
+            Get
+                Return If(FieldType = CType(-1, BaseFieldType), String.Empty, "Field")
+            End Get
+        End Property
+
 #End Region
 
         Public ReadOnly Property IsNumeric As Boolean

@@ -528,7 +528,7 @@ Namespace Model.Explorers
 
                 Select Case setting
                     Case SettingEnum.AddressBook_ColumnView_For_MailList
-                        defaultValue = Setting.Values.GetColumnViewForMailListValue(provider)
+                        defaultValue = Model.Setting.Values.GetColumnViewForMailListValue(provider)
                     Case Else
                         defaultValue = provider.Setting.LoadById(setting)
                 End Select

@@ -16,6 +16,12 @@ Namespace Model.Nodes
         Inherits GartaNiaObject
         Implements IComparable, ICloneable
 
+        ' Called once a loaded node's id, parent and permission fields are filled. The node
+        ' types of this model hold no Active Directory group of their own, so there is nothing to
+        ' set here; a node type that holds one overrides this.
+        Public Overridable Sub SetADGroup()
+        End Sub
+
 
         MustOverride ReadOnly Property Image() As Images
 

@@ -182,13 +182,22 @@ Namespace Model.Signing
       End Set
     End Property
 
-    Private _SignerRole As SigningEnums.SignerRole = SigningEnums.SignerRole.NONE
+    Private _SignerRole As SigningEnums.SignerRole = SigningEnums.SignerRole.Undefined
     Public Property SignerRoleCP() As SigningEnums.SignerRole
       Get
         Return _SignerRole
       End Get
       Set(value As SigningEnums.SignerRole)
         _SignerRole = value
+      End Set
+    End Property
+
+    Public Property cpi() As SigningEnums.SignerRole
+      Get
+        Return SignerRoleCP
+      End Get
+      Set(value As SigningEnums.SignerRole)
+        SignerRoleCP = value
       End Set
     End Property
 

@@ -57,7 +57,7 @@ Namespace Model.Web
         Private _DocumentNumber As String
         Public Const DocumentTitleMaxLength As Integer = 255
         Private _DocumentTitle As String = ""
-        Private _DocumentType As DocumentType
+        Private _DocumentType As Enums.DocumentType
 #End Region
 
 #Region " Properties "
@@ -260,11 +260,11 @@ Namespace Model.Web
         End Property
 
 
-        Public Property DocumentType As DocumentType
+        Public Property DocumentType As Enums.DocumentType
             Get
                 Return _DocumentType
             End Get
-            Set(value As DocumentType)
+            Set(value As Enums.DocumentType)
                 _DocumentType = value
             End Set
         End Property

@@ -2662,6 +2662,8 @@ Namespace Fundamentals.Model.Setting
         SigningInstallationId = 2718
         SigningAPIKey = 2719
         UserVariable_WorkflowVersion = 2720
+        Settings_AdminWebServiceAddress = 2721
+        Show_All_File_Statuses = 2722
         CVR_API_USER_NAME = CVR_User_Name
         CVR_API_URL = CVR_REST_API_URL
         CVR_API_PASSWORD = CVR_Password

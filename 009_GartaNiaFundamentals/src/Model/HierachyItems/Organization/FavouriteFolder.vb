@@ -32,6 +32,14 @@ Namespace Model.HierachyItems.Organization
     End Sub
 
     ''' <summary>
+    ''' Loads a favourite folder by id, with no explorer view and the server's own time and
+    ''' culture settings.
+    ''' </summary>
+    Public Overloads Shared Function LoadById(provider As Provider, id As Integer) As FavouriteFolder
+      Return TryCast(OrganizationItem.LoadById(provider, id, NodeType.FavoriteFolder, 0, 0, 0, String.Empty, String.Empty, String.Empty, False), FavouriteFolder)
+    End Function
+
+    ''' <summary>
     ''' The constructor is Friend, so code outside this assembly must create favourites through this
     ''' method.
     ''' </summary>

@@ -361,7 +361,7 @@ Namespace Model.Providers.Database
         ''' </summary>
         Public Overrides Function IsCreatedInDocumentStore(documentId As Integer) As Boolean
             Dim doc = Me.DatabaseProvider.Document.LoadById(documentId, False, False, False, False, False, False, False)
-            If (doc.Type = DocumentType.Word OrElse doc.Type = DocumentType.Html) Then
+            If (doc.Type = Enums.DocumentType.Word OrElse doc.Type = Enums.DocumentType.Html) Then
                 Dim docVersion = Me.DatabaseProvider.DocumentVersion.LoadLatest(documentId)
                 ' A Word or Html document with no version, or whose latest version is 0.0, counts
                 ' as not created. A version of 0.1 or 1.0 counts as created.

@@ -26,8 +26,8 @@ Namespace Model.Providers.Database
 
             ' The permission query is sent only when documents or files are searched and the
             ' provider asks for it. Searches for folders only pass an empty string.
-            If (search.SearchDocuments OrElse search.SearchFiles) AndAlso GartaNia.Fundamentals.Model.Search.UsePermissionQuery(DatabaseProvider) Then
-                reWriteQuery = GartaNia.Fundamentals.Model.Search.GetPermissionQuery(DatabaseProvider)
+            If (search.SearchDocuments OrElse search.SearchFiles) AndAlso GartaNia.Fundamentals.Model.Providers.Database.Search.UsePermissionQuery(DatabaseProvider) Then
+                reWriteQuery = GartaNia.Fundamentals.Model.Providers.Database.Search.GetPermissionQuery(DatabaseProvider)
             Else
                 reWriteQuery = String.Empty
             End If
@@ -69,8 +69,8 @@ Namespace Model.Providers.Database
             cmd.Parameters.Add("@OuFoldersFound", SqlDbType.Int).Direction = ParameterDirection.Output
             cmd.Parameters.Add("@MoreResultsPresent", SqlDbType.Bit).Direction = ParameterDirection.Output
 
-            cmd.Parameters.Add("@query", SqlDbType.NVarChar).Value = GartaNia.Fundamentals.Model.Search.GetSearchQuery(DatabaseProvider, search)
-            cmd.Parameters.Add("@SynonymQuery", SqlDbType.NVarChar).Value = GartaNia.Fundamentals.Model.Search.GetSearchSynonymQuery(DatabaseProvider, search)
+            cmd.Parameters.Add("@query", SqlDbType.NVarChar).Value = GartaNia.Fundamentals.Model.Providers.Database.Search.GetSearchQuery(DatabaseProvider, search)
+            cmd.Parameters.Add("@SynonymQuery", SqlDbType.NVarChar).Value = GartaNia.Fundamentals.Model.Providers.Database.Search.GetSearchSynonymQuery(DatabaseProvider, search)
             cmd.Parameters.Add("@EngineTime", SqlDbType.DateTime).Direction = ParameterDirection.Output
             cmd.Parameters.Add("@SearchPreferences", SqlDbType.NVarChar).Value = search.SearchPreferences.ToXmlString()
 

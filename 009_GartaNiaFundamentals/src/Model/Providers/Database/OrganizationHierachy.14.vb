@@ -420,7 +420,7 @@ Namespace Model.Providers.Database
 				.DocumentType = CType(dr.Type, Enums.DocumentType)
 				' Overrides the usage type chosen above. It must stay after the FileId check, or
 				' it would be overwritten.
-				If (dr.Type = CInt(DocumentType.DocumentTemplate)) AndAlso (.ParentType = NodeType.Document) Then
+				If (dr.Type = CInt(Enums.DocumentType.DocumentTemplate)) AndAlso (.ParentType = NodeType.Document) Then
 					.DocumentUsageType = Model.HierachyItems.Organization.Document.DocumentUsageTypes.MergeSourceTemplate
 				End If
 				.StatusId = dr.Status

@@ -188,7 +188,7 @@ Namespace Model.Providers.Database
                 ' columns.
                 For Each columndescriptor In columns
                     Dim newColumndescriptor As GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor =
-                        columndescriptor.Clone(copyChildren:=False)
+                        columndescriptor.Clone(False)
                     Dim columnPartsResponse As Dictionary(Of String, String) = New Dictionary(Of String, String)
 
                     ' Field names not found in fieldNameType add no part to the column.

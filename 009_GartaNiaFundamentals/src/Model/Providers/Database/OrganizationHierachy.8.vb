@@ -102,15 +102,15 @@ Namespace Model.Providers.Database
           GetExplorerViewInformation(DatabaseProvider, explorerViewId, Columns, SortColumns, controlTypeById, userReadableFieldIndex, MetaFormId, metafieldList, builtInFields, False)
         End If
 
-        ' One extractor cache per call, built for cultureName, is shared by every row so the
-        ' extractors are not rebuilt for each item.
-        extractors = New FieldExtractorCache(cultureName)
+        ' One extractor cache per call is shared by every row so the extractors are not rebuilt
+        ' for each item.
+        extractors = New FieldExtractorCache(DatabaseProvider)
 
         While data.Read
-          ' A row is skipped when result already holds an item with this OuId and table
-          ' tblOrganizationHierachy. The test scans the whole list for every row, so the cost
-          ' grows with the square of the row count.
-          If result.Where(Function(x) (x.Id = data.OuId) AndAlso (x.TableId = Enums.TableId.tblOrganizationHierachy)).Count() <= 0 Then
+          ' A row is skipped when result already holds an organisational unit with this id. The
+          ' test scans the whole list for every row, so the cost grows with the square of the row
+          ' count.
+          If result.Where(Function(x) (x.Id = data.Id) AndAlso (TypeOf x Is HierachyItems.Organization.OrganizationalUnit)).Count() <= 0 Then
             Select Case data.TableId
               Case Enums.TableId.tblFile
                 Dim file As HierachyItems.Organization.File = New HierachyItems.Organization.File(DatabaseProvider)
@@ -139,7 +139,7 @@ Namespace Model.Providers.Database
         ' Sorting is done only when a view id is given. With 0 or less, items keep the order the
         ' reader returned them in.
         If explorerViewId > 0 Then
-          result.Sort(SortColumns, , cultureName)
+          result.Sort(SortColumns, False, cultureName)
         End If
 
       Finally

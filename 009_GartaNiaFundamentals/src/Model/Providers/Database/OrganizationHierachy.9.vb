@@ -417,7 +417,7 @@ Namespace Model.Providers.Database
                     If Not document Is Nothing Then
                         ' Only these four document types report a file size. All other document
                         ' types give an empty string.
-                        If (document.DocumentType <> DocumentType.InAndOutgoingDocument AndAlso document.DocumentType <> DocumentType.OtherDocument AndAlso document.DocumentType <> DocumentType.WorkingDocument AndAlso document.DocumentType <> DocumentType.MailComposeDocument) Then
+                        If (document.DocumentType <> Enums.DocumentType.InAndOutgoingDocument AndAlso document.DocumentType <> Enums.DocumentType.OtherDocument AndAlso document.DocumentType <> Enums.DocumentType.WorkingDocument AndAlso document.DocumentType <> Enums.DocumentType.MailComposeDocument) Then
                             'Return Object is not ment to return filesize
                             Return String.Empty
                         Else
@@ -905,7 +905,7 @@ Namespace Model.Providers.Database
                     If Not document Is Nothing Then
                         If Not document.Details Is Nothing Then
                             If Not document.Details.DocumentMailList Is Nothing Then
-                                Return document.Details.DocumentMailList.CopyTo
+                                Return document.Details.DocumentMailList.CopyToDisplayName(", ")
                             End If
                         End If
                     End If

@@ -993,7 +993,7 @@ Namespace Model.Providers.Database.Web
                 End Get
             End Property
 
-            Public ReadOnly Property DocumentType As DocumentType
+            Public ReadOnly Property DocumentType As Enums.DocumentType
                 Get
                     ' DocumentType is cast from an integer without checking, like the other enum
                     ' columns.
@@ -1216,7 +1216,7 @@ Namespace Model.Providers.Database.Web
                 End Get
             End Property
 
-            Public ReadOnly Property DocumentType As DocumentType
+            Public ReadOnly Property DocumentType As Enums.DocumentType
                 Get
                     Return CType(GartaNiaDB.GetInteger(_DocumentType), Enums.DocumentType)
                 End Get
