@@ -1,0 +1,68 @@
+Imports System.ComponentModel
+Imports GartaNia.Fundamentals
+Imports GartaNia.Fundamentals.Enums
+
+' 009 GartaNiaFundamentals: the web-service protocol that every client job goes through, and the
+' object list the model hands around.
+Public Class FundamentalsModelTests
+
+    <Fact>
+    Public Sub ParametersTravelAsRequestXml()
+        Dim parameters As New WebService.Parameters()
+        parameters.Add("Id", 42)
+        parameters.Add("Flag", True)
+        parameters.Add("Name", "a<b & ""c""")
+        parameters.Add("Table", TableId.Document)
+        parameters.Add("id", 43)
+        Dim request As New WebService.Request(parameters.GetParmString())
+        Assert.Equal(43, request.GetInteger("ID"))
+        Assert.True(request.GetBoolean("flag"))
+        Assert.Equal("a<b & ""c""", request.GetString("name"))
+        Assert.Equal(CInt(TableId.Document), request.GetInteger("table"))
+        Assert.False(request.Contains("missing"))
+        Assert.Throws(Of ArgumentException)(Function() request.GetString("missing"))
+        Assert.Equal("", New WebService.Parameters().GetParmString())
+    End Sub
+
+    <Fact>
+    Public Sub ResponsePartsAreFoundByJobAndIndex()
+        Dim response As New WebService.Response()
+        response.AddResponsePart(Job.Security_Login, "first")
+        response.AddResponsePart(Job.Security_Login, "second")
+        Dim read As New WebService.Response(response.ToString())
+        Assert.Equal("second", read.GetResponsePart(Job.Security_Login, 1))
+        Assert.Equal("", read.GetResponsePart(Job.Security_Login, 2))
+        Assert.Equal("", read.GetResponsePart(Job.Security_Logout))
+    End Sub
+
+    <Fact>
+    Public Sub ServiceClientPostsTheJobAndReadsTheAnswer()
+        Dim posted As Loopback.Request = Nothing
+        Dim url = Loopback.Serve(1, Function(request)
+                                        posted = request
+                                        Return New Loopback.Reply With {.Body = Text.Encoding.UTF8.GetBytes("{""d"":""<response/>""}")}
+                                    End Function)
+        Dim client As New WebServiceClient.GartaNiaServiceClient(url & "/GartaNia")
+        Dim answer = client.Execute("<header/>", Job.Security_Login, "<params/>", TimeSpan.FromSeconds(20))
+        Assert.Equal("<response/>", answer)
+        Assert.StartsWith("POST /GartaNia/Execute ", posted.Line)
+        Dim body = Newtonsoft.Json.Linq.JObject.Parse(posted.Body)
+        Assert.Equal(CInt(Job.Security_Login), CInt(body("job")))
+        Assert.Equal("<params/>", CStr(body("request")))
+    End Sub
+
+    Public Class Item
+        Public Property Id As Integer
+        Public Property Name As String
+    End Class
+
+    <Fact>
+    Public Sub ObjectListSortsByPropertyAndJoinsIds()
+        Dim list As New Model.GartaNiaObjectList(Of Item)({New Item With {.Id = 3, .Name = "b"}, New Item With {.Id = 1, .Name = "c"}, New Item With {.Id = 2, .Name = "a"}})
+        Assert.True(list.ContainsId(2))
+        Assert.False(list.ContainsId(5))
+        list.Sort("Name", ListSortDirection.Descending)
+        Assert.Equal("1;3;2", list.GetIdsToString())
+    End Sub
+
+End Class
