@@ -305,10 +305,10 @@ Public MustInherit Class EmailContent
     ''' </summary>
     Protected Shared Function GetAssignedColumnHeader(ByVal emailType As NotificationEmailSentDates.EmailTypes, ByVal languageId As Integer) As String
         Select Case emailType
-            Case NotificationEmailSentDates.EmailTypes.ReminderAssignedByMeSingleMail, NotificationEmailSentDates.EmailTypes.ReminderAssignedByMeList
+            Case NotificationEmailSentDates.EmailTypes.StatusOverdueAssignedByMeSingleMail, NotificationEmailSentDates.EmailTypes.StatusOverdueAssignedByMeList
                 Return Label.GetLabel("@Task_AssignedTo", languageId)
 
-            Case NotificationEmailSentDates.EmailTypes.AssignedList, NotificationEmailSentDates.EmailTypes.ReminderAssignedToMeList
+            Case NotificationEmailSentDates.EmailTypes.AssignedList, NotificationEmailSentDates.EmailTypes.StatusOverdueAssignedToMeList
                 Return Label.GetLabel("@Task_AssignedBy", languageId)
 
             Case NotificationEmailSentDates.EmailTypes.AssignedSingleMail, NotificationEmailSentDates.EmailTypes.AssignedToUserList

@@ -10,7 +10,7 @@ Public Class EmailReminderAssignedByMeList
     Inherits EmailContent
 
 #Region "constants"
-    Private Const EMAIL_TYPE As EmailTypes = EmailTypes.ReminderAssignedByMeList
+    Private Const EMAIL_TYPE As EmailTypes = EmailTypes.StatusOverdueAssignedByMeList
 #End Region
 
 #Region "Members"
@@ -79,7 +79,7 @@ Public Class EmailReminderAssignedByMeList
         ' Add the Header cells
         AddHeaderSubject(dataRowHeader)
         ' The "assigned to" header matches the AssignedTo_DisplayName column filled below.
-        AddHeaderAssignedToOrBy(dataRowHeader, EmailTypes.ReminderAssignedByMeList)
+        AddHeaderAssignedToOrBy(dataRowHeader, EmailTypes.StatusOverdueAssignedByMeList)
 
         AddHeaderDueDate(dataRowHeader)
         AddHeaderPriority(dataRowHeader)

@@ -12,7 +12,7 @@ Public Class EmailReminderAssignedByMeSingleMail
     Inherits EmailContent
 
 #Region "constants"
-    Private Const EMAIL_TYPE As EmailTypes = EmailTypes.ReminderAssignedByMeSingleMail
+    Private Const EMAIL_TYPE As EmailTypes = EmailTypes.StatusOverdueAssignedByMeSingleMail
 #End Region
 
 #Region "Members"
@@ -86,7 +86,7 @@ Public Class EmailReminderAssignedByMeSingleMail
         Dim dataRowHeader As HtmlTableRow = New HtmlTableRow
         ' Add the Header cells
         AddHeaderSubject(dataRowHeader)
-        AddHeaderAssignedToOrBy(dataRowHeader, EmailTypes.ReminderAssignedByMeSingleMail)
+        AddHeaderAssignedToOrBy(dataRowHeader, EmailTypes.StatusOverdueAssignedByMeSingleMail)
         AddHeaderDueDate(dataRowHeader)
         AddHeaderPriority(dataRowHeader)
         AddHeaderTaskType(dataRowHeader)

@@ -11,7 +11,7 @@ Public Class EmailReminderAssignedToMeList
     Inherits EmailContent
 
 #Region "constants"
-    Private Const EMAIL_TYPE As EmailTypes = EmailTypes.ReminderAssignedToMeList
+    Private Const EMAIL_TYPE As EmailTypes = EmailTypes.StatusOverdueAssignedToMeList
 #End Region
 
 #Region "Members"
@@ -80,7 +80,7 @@ Public Class EmailReminderAssignedToMeList
         AddHeaderSubject(dataRowHeader)
         ' ReminderAssignedToMeList maps to the "assigned by" header, which matches the
         ' CreatedBy_DisplayName column below.
-        dataRowHeader.AddCell(GetHeaderCell25Percent(GetAssignedColumnHeader(EmailTypes.ReminderAssignedToMeList, User.Language)))
+        dataRowHeader.AddCell(GetHeaderCell25Percent(GetAssignedColumnHeader(EmailTypes.StatusOverdueAssignedToMeList, User.Language)))
 
         AddHeaderDueDate(dataRowHeader)
         AddHeaderPriority(dataRowHeader)

@@ -8,7 +8,7 @@ Imports GartaNia.Fundamentals.Model.Users
 Public Class EmailReminderAssignedToMeSingleMail
 	Inherits EmailContent
 
-	Private Const EMAIL_TYPE As Fundamentals.Model.Notification.NotificationEmailSentDates.EmailTypes = Fundamentals.Model.Notification.NotificationEmailSentDates.EmailTypes.ReminderAssignedToMe
+	Private Const EMAIL_TYPE As Fundamentals.Model.Notification.NotificationEmailSentDates.EmailTypes = Fundamentals.Model.Notification.NotificationEmailSentDates.EmailTypes.StatusOverdueAssignedToMeSingleMail
 
 	Private _Notification As Model.Notification.TaskNotification
 

@@ -8,7 +8,7 @@ Imports GartaNia.Fundamentals.Model.Users
 Public Class EmailReminderNotAssignedList
 	Inherits EmailContent
 
-	Private Const EMAIL_TYPE As Model.Notification.NotificationEmailSentDates.EmailTypes = Model.Notification.NotificationEmailSentDates.EmailTypes.ListReminderNotAssigned
+	Private Const EMAIL_TYPE As Model.Notification.NotificationEmailSentDates.EmailTypes = Model.Notification.NotificationEmailSentDates.EmailTypes.StatusOverdueNotAssignedList
 
 
 	Private _NotificationList As Model.GartaNiaObjectList(Of Model.Notification.Notification)

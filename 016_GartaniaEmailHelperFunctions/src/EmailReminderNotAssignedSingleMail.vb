@@ -8,7 +8,7 @@ Imports GartaNia.Fundamentals.Model.Users
 Public Class EmailReminderNotAssignedSingleMail
 	Inherits EmailContent
 
-	Private Const EMAIL_TYPE As Fundamentals.Model.Notification.NotificationEmailSentDates.EmailTypes = Fundamentals.Model.Notification.NotificationEmailSentDates.EmailTypes.ReminderNotAssigned
+	Private Const EMAIL_TYPE As Fundamentals.Model.Notification.NotificationEmailSentDates.EmailTypes = Fundamentals.Model.Notification.NotificationEmailSentDates.EmailTypes.StatusOverdueNotAssignedSingleMail
 
 	Private _Notification As Model.Notification.TaskNotification
 

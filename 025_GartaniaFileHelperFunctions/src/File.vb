@@ -924,9 +924,9 @@ Public Class File
 		Dim result As DateTime = DateTime.Now
 
 		Dim dropDown As Model.Setting.DropDownValueNew = Model.Settings.AllSettings(setting).Value
-		If CInt(dropDown.Value) = 10039 Then
+		If CInt(dropDown.Value(Model.Setting.TypeSetting.UserSetting)) = 10039 Then
 			result = (New FileInfo(fullPath)).CreationTime
-		ElseIf CInt(dropDown.Value) = 10047 Then
+		ElseIf CInt(dropDown.Value(Model.Setting.TypeSetting.UserSetting)) = 10047 Then
 			result = (New FileInfo(fullPath)).LastWriteTime
 		End If
 

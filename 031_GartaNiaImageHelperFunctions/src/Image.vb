@@ -9,7 +9,6 @@ Imports CommonEnums
 Imports GartaNia.Fundamentals
 Imports GartaNia.Fundamentals.Enums
 Imports GartaNia.Fundamentals.Model
-Imports GartaNia.Fundamentals.Model.Setting
 Imports GartaNia.Fundamentals.Model.Users
 
 #End Region
@@ -271,7 +270,7 @@ Public Class Image
         Try
             Dim imgDst As System.Drawing.Image = _
                 Model.Imaging.FitImage _
-                (srcBitmap, size, Model.Imaging.ImageFitOptions.DownsampleOnly)
+                (srcBitmap, size, Model.Imaging.ImageFitOptions.Shrink)
             CreateDestinationFolder(dstFileName)
             ' Copies the metadata, including the EXIF orientation, so the output keeps the
             ' source's tags.
@@ -292,7 +291,7 @@ Public Class Image
     Public Shared Sub ZoomImageNew(srcBitmap As Bitmap, dstFileName As String, size As Size, imageFormat As ImageFormat)
         Dim imgDst As System.Drawing.Image = _
             Model.Imaging.FitImage _
-            (srcBitmap, size, Model.Imaging.ImageFitOptions.DownsampleOnly)
+            (srcBitmap, size, Model.Imaging.ImageFitOptions.Shrink)
         CreateDestinationFolder(dstFileName)
 
 
@@ -584,7 +583,7 @@ Public Class Image
         ' StartsWith and the Replace calls below compare case-sensitively, so pathAndAlias must
         ' match the casing used in fileName.
         If Not fileName.StartsWith(pathAndAlias) Then
-            fileName = Functions.IO.Path.Combine(pathAndAlias, fileName, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
+            fileName = Fundamentals.Functions.IO.Path.Combine(pathAndAlias, fileName, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing)
         End If
 
         Dim result As String
@@ -593,10 +592,10 @@ Public Class Image
         Dim extension = Path.GetExtension(fileName)
 
         'Get new Related Documents path
-        Dim relatedDocumentsFolder As String = Path.GetDirectoryName(fileName).Replace(pathAndAlias, Functions.IO.Path.Combine(pathAndAlias, "\Related documents", Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing))
+        Dim relatedDocumentsFolder As String = Path.GetDirectoryName(fileName).Replace(pathAndAlias, Fundamentals.Functions.IO.Path.Combine(pathAndAlias, "\Related documents", Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing))
         If getShortFileName Then
             ' The short form strips the Related documents root, leaving a name relative to it.
-            result = Path.Combine(relatedDocumentsFolder, shortFileName & "_" & width & "x" & height & extension).Replace(Functions.IO.Path.Combine(pathAndAlias, "\Related documents", Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing), "")
+            result = Path.Combine(relatedDocumentsFolder, shortFileName & "_" & width & "x" & height & extension).Replace(Fundamentals.Functions.IO.Path.Combine(pathAndAlias, "\Related documents", Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing), "")
         Else
             result = Path.Combine(relatedDocumentsFolder, shortFileName & "_" & width & "x" & height & extension)
         End If
@@ -737,14 +736,14 @@ Public Class Image
 
 
     Public Shared Function UseResizeImage() As Setting.SettingDropDownItemNew
-        Return CType(Settings.AllSettings(Setting.SettingEnum.UseResizeImage).Value, Setting.DropDownValueNew).Value(Setting.TypeSetting.AllSettings)
+        Return CType(Settings.AllSettings(Setting.SettingEnum.UseResizeImage).Value, Setting.DropDownValueNew).Value(Setting.TypeSetting.UserSetting)
     End Function
 
     Public Shared Function GetResizeImageResolutionName(currentUser As User) As String
         Dim resultString = ""
         Dim settingValue As Setting.DropDownValueNew = CType(Settings.AllSettings(Setting.SettingEnum.ImageResolution).Value, Setting.DropDownValueNew)
         If settingValue IsNot Nothing Then
-            Select Case settingValue.Value(TypeSetting.AllSettings)
+            Select Case settingValue.Value(TypeSetting.UserSetting)
                 Case Setting.SettingDropDownItemNew.ResolutionSmall '640x480.
                     Return Label.GetLabel("@general_picturesizesmaller", currentUser)
                 Case Setting.SettingDropDownItemNew.Resolution800x600 '800x600.
@@ -767,7 +766,7 @@ Public Class Image
     ''' </summary>
     Public Shared Function RotateOnLoad() As Boolean
         Dim override As Setting.DropDownValueNew = CType(Settings.AllSettings(Setting.SettingEnum.AutoRotateImgesInDoc4HandlerOnLoad).Value, Setting.DropDownValueNew)
-        If override Is Nothing OrElse override.Value(TypeSetting.AllSettings) = Setting.SettingDropDownItemNew.ShowOnly Then
+        If override Is Nothing OrElse override.Value(TypeSetting.UserSetting) = Setting.SettingDropDownItemNew.ShowOnly Then
             Return True
         Else
             Return False
@@ -781,7 +780,7 @@ Public Class Image
 
         Dim settingValue As Setting.DropDownValueNew = CType(Settings.AllSettings(Setting.SettingEnum.ImageResolution).Value, Setting.DropDownValueNew)
         If settingValue IsNot Nothing Then
-            Return settingValue.Value(TypeSetting.AllSettings)
+            Return settingValue.Value(TypeSetting.UserSetting)
         Else
             Return Setting.SettingDropDownItemNew.ResolutionOriginal
         End If
@@ -1003,7 +1002,7 @@ Public Class Image
             If bitmapImage IsNot Nothing Then bitmapImage.Dispose()
         End Try
 
-        Return Functions.File.FileExists(thumbnailPath)
+        Return Fundamentals.Functions.File.FileExists(thumbnailPath)
     End Function
 
     Public Shared Function ConvertToIcon(image As System.Drawing.Image) As Icon

@@ -359,7 +359,7 @@ Public Class Document
 
 
     'corrects document name if needed
-    Public Shared Sub CheckAndChangeNameIfNeeded(document As Model.Document, uniqueDocumentTitlesSetting As Setting.SettingDropDownItemNew)
+    Public Shared Sub CheckAndChangeNameIfNeeded(document As Model.Document, uniqueDocumentTitlesSetting As Model.Setting.SettingDropDownItemNew)
 
         If document Is Nothing Then Return
 
@@ -367,10 +367,10 @@ Public Class Document
         ' empty Case does not return. NoRestriction and any other value leave the title as it
         ' is.
         Select Case uniqueDocumentTitlesSetting
-            Case Setting.SettingDropDownItemNew.UniqueDocumentTitleOptionWithExtension
+            Case Model.Setting.SettingDropDownItemNew.UniqueDocumentTitleOptionWithExtension
                 'unique - document names can be the same if extensions differ
-            Case Setting.SettingDropDownItemNew.UniqueDocumentTitleOptionWithoutExtension
-            Case Setting.SettingDropDownItemNew.UniqueDocumentTitleOptionNoRestriction
+            Case Model.Setting.SettingDropDownItemNew.UniqueDocumentTitleOptionWithoutExtension
+            Case Model.Setting.SettingDropDownItemNew.UniqueDocumentTitleOptionNoRestriction
                 Return
             Case Else
                 Return
@@ -379,7 +379,7 @@ Public Class Document
         ' In the WithoutExtension mode the extension stays empty, so titles are compared
         ' without it.
         Dim extension = ""
-        If uniqueDocumentTitlesSetting = Setting.SettingDropDownItemNew.UniqueDocumentTitleOptionWithExtension Then
+        If uniqueDocumentTitlesSetting = Model.Setting.SettingDropDownItemNew.UniqueDocumentTitleOptionWithExtension Then
             'unique - document names can be the same if extension differ
             extension = document.Extension
         End If

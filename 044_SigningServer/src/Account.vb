@@ -82,7 +82,7 @@ Public Class Account
 
     Private Shared Sub UpdateAccount(ByRef target As GartaNia.Fundamentals.Model.Signing.Account, entity As AccountEntity)
         If (entity) IsNot Nothing AndAlso (entity) IsNot Nothing Then
-            target.Account = entity.Account
+            target.cph = entity.Account
             target.AccountId = entity.AccountId
             target.LastAccess = entity.LastAccess.Value
             target.Name = entity.Name

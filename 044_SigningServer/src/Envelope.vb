@@ -206,7 +206,7 @@ Public Class Envelope
             Else
                 exceptionMessage &= vbCrLf & "JsonResponseString: null"
             End If
-            LogException.MultipleLog(provider, exceptionMessage, ExceptionType.SigningException, True, 5)
+            LogException.MultipleLog(provider, exceptionMessage, ExceptionType.SigningService, True, 5)
             Throw ex
         End Try
     End Function
@@ -541,7 +541,7 @@ Public Class Envelope
             ' The current stack trace is appended so the log shows which conversion path hit the
             ' problem.
             Dim exceptionData = exceptionHeader & vbCrLf & System.Environment.StackTrace
-            LogException.MultipleLog(provider, exceptionData, ExceptionType.SigningException, isAuditLogged, 2)
+            LogException.MultipleLog(provider, exceptionData, ExceptionType.SigningService, isAuditLogged, 2)
         Catch
         End Try
     End Sub

@@ -163,7 +163,7 @@ Public Class EnvelopeDocument
             envelopeDocumentEntity = New EnvelopeDocumentEntity
             UpdateEnvelopeDocumentEntity(envelopeDocumentEntity, envelopeDocument)
             If withTabs AndAlso Not envelopeDocument.Tabs Is Nothing Then
-                For Each tab In envelopeDocument.Tabs
+                For Each tab As Signing.EnvelopeDocumentTab In envelopeDocument.Tabs
                     ' This overwrites DocumentId on the caller's own tab objects, so each sent
                     ' tab always points at this document.
                     tab.DocumentId = envelopeDocument.EnvelopeDocumentId

@@ -38,12 +38,12 @@ Public Class PortalStatus
         Catch ex As SigningApiException
             ' A SigningApiException keeps its message for display. Any other failure sets only
             ' the code.
-            portalStatus.Code = Signing.SigningPortalStatus.ServerUnhealthy
+            portalStatus.Code = Signing.SigningPortalStatus.NotOperational
             portalStatus.Message = ex.Message
         Catch ex As Exception
             ' This also covers a body that fails to deserialize. The status is then the one
             ' created above, with only its code changed.
-            portalStatus.Code = Signing.SigningPortalStatus.ServerUnhealthy
+            portalStatus.Code = Signing.SigningPortalStatus.NotOperational
         End Try
         Return portalStatus
     End Function

@@ -121,10 +121,10 @@ Public Class Signer
 
     Catch signEx As SigningApiException
       Dim ex As String = $"{signEx.ToString}{vbNewLine}-------107175------{vbNewLine}{signEx.GetExtendedInfo}"
-      LogException.Log(provider, ex, ExceptionType.Error, True)
+      LogException.Log(provider, ex, ExceptionType.Exception, True)
       Throw signEx
     Catch generalEx As Exception
-      LogException.Log(provider, generalEx.ToString, ExceptionType.Error, True)
+      LogException.Log(provider, generalEx.ToString, ExceptionType.Exception, True)
     End Try
   End Sub
 
@@ -138,10 +138,10 @@ Public Class Signer
 
     Catch signEx As SigningApiException
       Dim ex As String = $"{signEx.ToString}{vbNewLine}-------107175------{vbNewLine}{signEx.GetExtendedInfo}"
-      LogException.Log(provider, ex, ExceptionType.Error, True)
+      LogException.Log(provider, ex, ExceptionType.Exception, True)
       Throw signEx
     Catch generalEx As Exception
-      LogException.Log(provider, generalEx.ToString, ExceptionType.Error, True)
+      LogException.Log(provider, generalEx.ToString, ExceptionType.Exception, True)
     End Try
   End Sub
 

@@ -12,5 +12,9 @@ Public Enum OfflineState
 	' Further members that callers use, numbered after the last value in order of first use.
 	[ReadOnly] = 5
 	SmartOffline = 6
+	AmendmentWait = 7
+	DoneWait = 8
+	NotCheckedIn = 9
+	VersionWait = 10
 End Enum
 End Namespace

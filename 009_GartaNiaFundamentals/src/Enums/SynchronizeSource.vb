@@ -1,7 +1,7 @@
 Namespace Enums
 ''' <summary>
 ''' Values are explicit and not in listed order: Custom1 to Custom3 take 101 to 103, above the 0 to
-''' 26 range.
+''' 27 range.
 ''' </summary>
 Public Enum SynchronizeSource
 	NoSyncronized = 0
@@ -40,5 +40,6 @@ Public Enum SynchronizeSource
 	Uniconta = 25
 
 	EntraId = 26 'SyncronizeSource = 26 is used for EntraId sync source. This is not a real sync source, but it is used to identify the source of the update from EntraId.
+	CVRPUnit = 27 ' A production unit (P-number) read from the CVR register.
 End Enum
 End Namespace

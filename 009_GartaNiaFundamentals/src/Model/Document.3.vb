@@ -101,7 +101,7 @@ Partial Public Class Document
             _JournalItems = value
         End Set
     End Property
-    Public Property Parts(IsLoadParts As Boolean, Optional loadAllData As Boolean = False, Optional loadContactData As Boolean = False) As GartaNiaObjectList(Of Part.Part)
+    Public Property Parts(Optional IsLoadParts As Boolean = True, Optional loadAllData As Boolean = False, Optional loadContactData As Boolean = False) As GartaNiaObjectList(Of Part.Part)
         Get
             If _Parts Is Nothing AndAlso _Id > 0 Then
                 If IsLoadParts Then

@@ -378,7 +378,7 @@ Namespace Model
         ''' Parts(False) first, or reading on an unsaved file, leaves later Parts(True) and PartList
         ''' returning that empty list until Nothing is assigned. The setter ignores the argument.
         ''' </summary>
-        Public Property Parts(IsLoadParts As Boolean) As GartaNiaObjectList(Of Part.Part)
+        Public Property Parts(Optional IsLoadParts As Boolean = True) As GartaNiaObjectList(Of Part.Part)
             Get
                 If _Parts Is Nothing AndAlso _Id > 0 Then
                     If IsLoadParts Then

@@ -24,7 +24,7 @@ Namespace CVR
             If hit._source.Vrvirksomhed.sidstOpdateret.HasValue Then company.ModificationDate = hit._source.Vrvirksomhed.sidstOpdateret.Value
             ' cvrNummer is read as an Integer, so the text has no leading zeros.
             company.CVR = hit._source.Vrvirksomhed.cvrNummer.ToString
-            company.SynchronizeSource = SynchronizeSource.CVR
+            company.SynchronizeSource = SynchronizeSource.CVRDataBase
             FillContactAddress(company, hit._source.Vrvirksomhed.virksomhedMetadata.nyesteBeliggenhedsadresse)
             FillPhone(company, hit._source.Vrvirksomhed.telefonNummer)
             FillEmail(company, hit._source.Vrvirksomhed.elektroniskPost)

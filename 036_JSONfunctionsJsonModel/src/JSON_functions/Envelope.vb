@@ -27,7 +27,7 @@ Namespace Global.JSON_functions
 			' Unlocking applies only to these four ended substatuses, and only when the setting is
 			' Yes.
 			If envelope.SubStatus = SigningEnums.EnvelopeSubStatus.Canceled OrElse envelope.SubStatus = SigningEnums.EnvelopeSubStatus.Rejected OrElse envelope.SubStatus = SigningEnums.EnvelopeSubStatus.Expired OrElse envelope.SubStatus = SigningEnums.EnvelopeSubStatus.GoneLive_Incomplete Then
-				If setting_UnlockDocumentsOnFailed_619_R1_14 = GartaNia.Fundamentals.Enums.SettingOptionYesNo.Yes Then
+				If setting_UnlockDocumentsOnFailed_619_R1_14 = GartaNia.Fundamentals.Model.Setting.SettingDropDownItemNew.Yes Then
 					canUnLock = True
 				End If
 			End If
@@ -84,7 +84,7 @@ Namespace Global.JSON_functions
 				' The id overload reloads the document after the unlock. If the earlier reload
 				' failed, the before-event object is Nothing, so no DocumentTypeChanged body is
 				' built and no event is queued.
-				WebHooksQueueManager.ExecuteWebHooksQueuing(provider, GartaNia.Fundamentals.Enums.TableId.Document, Model.WebHook.WebHookEventType.DocumentTypeChanged, If(loadedCurrDocument Is Nothing, currDocument.DocumentTypeId, loadedCurrDocument.DocumentTypeId), currDocument.Id, loadedCurrDocument)
+				WebHooksQueueManager.ExecuteWebHooksQueuing(provider, GartaNia.Fundamentals.Enums.TableId.Document, Model.WebHook.WebHookEventType.OnDocumentPropertiesUpdated, If(loadedCurrDocument Is Nothing, currDocument.DocumentTypeId, loadedCurrDocument.DocumentTypeId), currDocument.Id, loadedCurrDocument)
 			Else
 				''its ok - the doc isn't locked..
 			End If

@@ -88,7 +88,7 @@ Namespace Global.JSON_functions
 			Select Case eventType
 
 			'--------------Files------------------
-				Case Model.WebHook.WebHookEventType.FileCreated '= 1
+				Case Model.WebHook.WebHookEventType.OnCaseCreated '= 1
 					If TypeOf SenderObject Is GartaNia.Fundamentals.Model.File Then
 						Dim currentFile = CType(SenderObject, GartaNia.Fundamentals.Model.File)
 						jsonObject = JSON_functions.JsonModel.File.CreateJsonModelObject(provider, currentFile, Nothing, 0)
@@ -96,7 +96,7 @@ Namespace Global.JSON_functions
 
 				' Archive events need the file before the event as well. If either object is not a
 				' File, no body is built.
-				Case Model.WebHook.WebHookEventType.FileArchived, Model.WebHook.WebHookEventType.FileUnarchived '= 2 ,= 3
+				Case Model.WebHook.WebHookEventType.OnCaseArchived, Model.WebHook.WebHookEventType.OnCaseUnarchived '= 2 ,= 3
 					If TypeOf SenderObject Is GartaNia.Fundamentals.Model.File AndAlso TypeOf SenderObjectBeforeEvent Is GartaNia.Fundamentals.Model.File Then
 						Dim currentFile = CType(SenderObject, GartaNia.Fundamentals.Model.File)
 						Dim oldFile As GartaNia.Fundamentals.Model.File = CType(SenderObjectBeforeEvent, GartaNia.Fundamentals.Model.File)
@@ -104,57 +104,57 @@ Namespace Global.JSON_functions
 					End If
 
 			'--------------Posts------------------		
-				Case Model.WebHook.WebHookEventType.FilePostAdded
+				Case Model.WebHook.WebHookEventType.OnCaseConversationCreated
 					' The three post events build the same file model. Only they pass
 					' conversationObject, so the post and its attachments go into the body.
 					If TypeOf SenderObject Is GartaNia.Fundamentals.Model.File Then
 						Dim currentFile = CType(SenderObject, GartaNia.Fundamentals.Model.File)
 						jsonObject = JSON_functions.JsonModel.File.CreateJsonModelObject(provider, currentFile, conversationObject, 0)
 					End If
-				Case Model.WebHook.WebHookEventType.FilePostEdited
+				Case Model.WebHook.WebHookEventType.OnCaseConversationUpdated
 					If TypeOf SenderObject Is GartaNia.Fundamentals.Model.File Then
 						Dim currentFile = CType(SenderObject, GartaNia.Fundamentals.Model.File)
 						jsonObject = JSON_functions.JsonModel.File.CreateJsonModelObject(provider, currentFile, conversationObject, 0)
 					End If
-				Case Model.WebHook.WebHookEventType.FilePostDeleted
+				Case Model.WebHook.WebHookEventType.OnCaseConversationDeleted
 					If TypeOf SenderObject Is GartaNia.Fundamentals.Model.File Then
 						Dim currentFile = CType(SenderObject, GartaNia.Fundamentals.Model.File)
 						jsonObject = JSON_functions.JsonModel.File.CreateJsonModelObject(provider, currentFile, conversationObject, 0)
 					End If
 
 			'--------------Document------------------		
-				Case Model.WebHook.WebHookEventType.DocumentCreated '= 1001
+				Case Model.WebHook.WebHookEventType.OnDocumentCreated '= 1001
 					If TypeOf SenderObject Is GartaNia.Fundamentals.Model.Document Then
 						Dim currentDocument = CType(SenderObject, GartaNia.Fundamentals.Model.Document)
 						jsonObject = JSON_functions.JsonModel.Document.CreateJsonModelObject(provider, currentDocument, 0)
 					End If
 				' Type change, archive and unarchive all need both documents to build a change
 				' model. Without the earlier Document there is no body.
-				Case Model.WebHook.WebHookEventType.DocumentTypeChanged, Model.WebHook.WebHookEventType.DocumentArchived, Model.WebHook.WebHookEventType.DocumentUnarchived '1002, 1006, 1007
+				Case Model.WebHook.WebHookEventType.OnDocumentPropertiesUpdated, Model.WebHook.WebHookEventType.OnDocumentArchived, Model.WebHook.WebHookEventType.OnDocumentUnarchived '1002, 1006, 1007
 					If TypeOf SenderObject Is GartaNia.Fundamentals.Model.Document AndAlso TypeOf SenderObjectBeforeEvent Is GartaNia.Fundamentals.Model.Document Then
 						Dim newDoc As GartaNia.Fundamentals.Model.Document = CType(SenderObject, GartaNia.Fundamentals.Model.Document)
 						Dim oldDoc As GartaNia.Fundamentals.Model.Document = CType(SenderObjectBeforeEvent, GartaNia.Fundamentals.Model.Document)
 						jsonObject = JSON_functions.JsonModel.DocumentChange.CreateJsonModelObject(provider, newDoc, oldDoc, 0)
 					End If
 				' Version events expect a DocumentVersion as sender, not a Document.
-				Case Model.WebHook.WebHookEventType.DocumentVersionCreated, Model.WebHook.WebHookEventType.DocumentVersionModified '1003, 1004
+				Case Model.WebHook.WebHookEventType.OnDocumentVersionCreated, Model.WebHook.WebHookEventType.OnDocumentVersionModified '1003, 1004
 					If TypeOf SenderObject Is GartaNia.Fundamentals.Model.DocumentVersion Then
 						jsonObject = JSON_functions.JsonModel.DocumentVersion.CreateJsonModelObject(CType(SenderObject, GartaNia.Fundamentals.Model.DocumentVersion))
 					End If
 				' Check-out and check-in send the full current document, with no before state.
-				Case Model.WebHook.WebHookEventType.DocumentCheckedOut, Model.WebHook.WebHookEventType.DocumentCheckedIn '1005, 1008
+				Case Model.WebHook.WebHookEventType.OnDocumentCheckedOut, Model.WebHook.WebHookEventType.OnDocumentCheckedIn '1005, 1008
 					If TypeOf SenderObject Is GartaNia.Fundamentals.Model.Document Then
 						Dim currentDocument = CType(SenderObject, GartaNia.Fundamentals.Model.Document)
 						jsonObject = JSON_functions.JsonModel.Document.CreateJsonModelObject(provider, currentDocument, 0)
 					End If
 
 			'--------------Person------------------
-				Case Model.WebHook.WebHookEventType.PersonCreated '= 2001
+				Case Model.WebHook.WebHookEventType.OnPersonCreated '= 2001
 					If TypeOf SenderObject Is GartaNia.Fundamentals.Model.AddressBook.Person Then
 						Dim currentPerson = CType(SenderObject, GartaNia.Fundamentals.Model.AddressBook.Person)
 						jsonObject = JSON_functions.JsonModel.Person.CreateJsonModelObject(provider, currentPerson, 0)
 					End If
-				Case Model.WebHook.WebHookEventType.PersonChanged '= 2002
+				Case Model.WebHook.WebHookEventType.OnPersonUpdated '= 2002
 					If TypeOf SenderObject Is GartaNia.Fundamentals.Model.AddressBook.Person AndAlso TypeOf SenderObjectBeforeEvent Is GartaNia.Fundamentals.Model.AddressBook.Person Then
 						Dim newPerson = CType(SenderObject, GartaNia.Fundamentals.Model.AddressBook.Person)
 						Dim oldPerson = CType(SenderObjectBeforeEvent, GartaNia.Fundamentals.Model.AddressBook.Person)
@@ -162,12 +162,12 @@ Namespace Global.JSON_functions
 					End If
 
 			'--------------Company------------------
-				Case Model.WebHook.WebHookEventType.CompanyCreated '= 3001
+				Case Model.WebHook.WebHookEventType.OnCompanyCreated '= 3001
 					If TypeOf SenderObject Is GartaNia.Fundamentals.Model.AddressBook.Company Then
 						Dim currentCompany = CType(SenderObject, GartaNia.Fundamentals.Model.AddressBook.Company)
 						jsonObject = JSON_functions.JsonModel.Company.CreateJsonModelObject(provider, currentCompany, 0)
 					End If
-				Case Model.WebHook.WebHookEventType.CompanyChanged '= 3002
+				Case Model.WebHook.WebHookEventType.OnCompanyUpdated '= 3002
 					If TypeOf SenderObject Is GartaNia.Fundamentals.Model.AddressBook.Company AndAlso TypeOf SenderObjectBeforeEvent Is GartaNia.Fundamentals.Model.AddressBook.Company Then
 						Dim newCompany = CType(SenderObject, GartaNia.Fundamentals.Model.AddressBook.Company)
 						Dim oldCompany = CType(SenderObjectBeforeEvent, GartaNia.Fundamentals.Model.AddressBook.Company)
@@ -197,7 +197,8 @@ Namespace Global.JSON_functions
 		Public Shared Sub ExecuteWebHookQueuingManually(provider As Provider, ByVal webHookId As Integer, ByVal SenderObject As GartaNiaObject, Optional ByRef Webhook As GartaNia.Fundamentals.Model.WebHook.WebHook = Nothing)
 			Webhook = GartaNia.Fundamentals.Model.WebHook.WebHook.LoadById(provider, webHookId)
 			If Webhook IsNot Nothing AndAlso Webhook.Enabled Then
-				Dim currentWebHookEvent = GartaNia.Fundamentals.Model.WebHook.WebHookEvent.Create(provider, Webhook.WebHookId)
+				Dim currentWebHookEvent = GartaNia.Fundamentals.Model.WebHook.WebHookEvent.Create(provider)
+				currentWebHookEvent.WebHookId = Webhook.WebHookId
 				currentWebHookEvent.JsonBody = Helper.GenerateJsonBody(provider, SenderObject, Webhook.TableId)
 				currentWebHookEvent.ObjectId = SenderObject.GetGartaNiaObjectId
 				currentWebHookEvent.TableId = Webhook.TableId
@@ -223,7 +224,8 @@ Namespace Global.JSON_functions
 
 				'------  Create new webhook event and save in database  ------
 				If CalculateIsApprovedJsonModel Then
-					Dim currentWebHookEvent = Model.WebHook.WebHookEvent.Create(manager.Provider, currentWebhook.WebHookId)
+					Dim currentWebHookEvent = Model.WebHook.WebHookEvent.Create(manager.Provider)
+					currentWebHookEvent.WebHookId = currentWebhook.WebHookId
 					currentWebHookEvent.JsonBody = currentJsonBody
 					currentWebHookEvent.ObjectId = manager.SenderObjectId
 					currentWebHookEvent.TableId = currentWebhook.TableId
@@ -280,7 +282,7 @@ Namespace Global.JSON_functions
 						currentSenderObject = Model.File.LoadById(provider, SenderObjectId, False, False, True, True, False, False)
 					Case Enums.TableId.Document
 						' For version events the id is a DocumentVersion id.
-						If eventType = Model.WebHook.WebHookEventType.DocumentVersionCreated OrElse eventType = Model.WebHook.WebHookEventType.DocumentVersionModified Then
+						If eventType = Model.WebHook.WebHookEventType.OnDocumentVersionCreated OrElse eventType = Model.WebHook.WebHookEventType.OnDocumentVersionModified Then
 							currentSenderObject = Model.DocumentVersion.LoadById(provider, SenderObjectId)
 						Else
 							currentSenderObject = Model.Document.LoadById(provider, SenderObjectId, True, False, False, True, False, False, False)

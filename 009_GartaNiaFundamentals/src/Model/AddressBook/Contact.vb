@@ -630,7 +630,7 @@ Namespace Model.AddressBook
 
         Private _Parts As GartaNiaObjectList(Of Model.Part.Part)
 
-        Public Property Parts(ByVal IsLoadParts As Boolean) As GartaNiaObjectList(Of Model.Part.Part)
+        Public Property Parts(Optional ByVal IsLoadParts As Boolean = True) As GartaNiaObjectList(Of Model.Part.Part)
             Get
                 ' With IsLoadParts False and nothing loaded, an empty list is created and cached
                 ' below. After that, PartsAreLoaded is True and even Parts(True) no longer queries

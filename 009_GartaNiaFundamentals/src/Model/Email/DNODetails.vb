@@ -8,6 +8,8 @@ Namespace Model.Email
   ''' </summary>
   Public Class DNODetails : Inherits GartaNiaObject
     Public Enum SelectedTabFieldType As Integer
+      ' The tab the record opens on by default; a link leaves the selectTab attribute out for it.
+      CurrentTab = 0
       Initial = 1
       ConversationControl = 2
     End Enum

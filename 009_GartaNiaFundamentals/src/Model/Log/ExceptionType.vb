@@ -46,5 +46,7 @@ Namespace Model.Log
         ngDPService = 39
         EntraIdSyncService = 40
         OWA = 41
+        ' Further member that callers use (030 ShortLifeObjectCache, 008), numbered after the last value.
+        Exception = 42
     End Enum
 End Namespace

@@ -35,6 +35,14 @@ Namespace Model.Notification
       DocumentFlowAction_Assigned
       DocumentFlowAction_Completed
 
+      ' Further members that 016's e-mail bodies use, appended so stored values keep their meaning.
+      AssignedSingleMail
+      AssignedList
+      AssignedToUserList
+      Assigned_to_user
+      EmailSimple
+      EmailCreator_TaskCompleted
+
     End Enum
 
     ''' <summary>

@@ -328,5 +328,11 @@ Namespace Model.Setting
         Sms_Validation = 10364
         Sms_Validation_With_Full_Phonelink = 10365
         Sms_Validation_With_LastFour_Phonelink = 10366
+        ResolutionSmall = 10367
+        Resolution800x600 = 10368
+        ResolutionMedium = 10369
+        ResolutionHigh = 10370
+        ResolutionOriginal = 10371
+        ShowOnly = 10372
     End Enum
 End Namespace

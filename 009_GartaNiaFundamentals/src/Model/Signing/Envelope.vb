@@ -627,7 +627,7 @@ Public Class Envelope
     End Set
   End Property
   '=========================================================
-  Public Property Signers(loadIfNotLoaded As Boolean) As GartaNiaObjectList(Of Signer)
+  Public Property Signers(Optional loadIfNotLoaded As Boolean = True) As GartaNiaObjectList(Of Signer)
     Get
       ' Nothing is loaded when loadIfNotLoaded is False.
       If Me._Signers Is Nothing
@@ -665,7 +665,7 @@ Public Class Envelope
     End Get
   End Property
   '=========================================================
-  Public Property EnvelopeDocuments(loadIfNotLoaded As Boolean) As GartaNiaObjectList(Of EnvelopeDocument)
+  Public Property EnvelopeDocuments(Optional loadIfNotLoaded As Boolean = True) As GartaNiaObjectList(Of EnvelopeDocument)
     Get
       ' As with Signers, a read with loadIfNotLoaded False caches an empty list. After that, a
       ' read with True returns it without loading.

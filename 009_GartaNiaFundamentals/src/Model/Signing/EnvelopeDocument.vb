@@ -40,7 +40,7 @@ Namespace Model.Signing
     ''' Same caching rule as Envelope, keyed on InternalDocumentId. A load passes False for every
     ''' optional flag of LoadById.
     ''' </summary>
-    Public Property [Document](loadIfNotLoaded As Boolean) As Document
+    Public Property [Document](Optional loadIfNotLoaded As Boolean = True) As Document
       Get
         If _Document Is Nothing AndAlso InternalDocumentId > 0 Then
           If loadIfNotLoaded Then

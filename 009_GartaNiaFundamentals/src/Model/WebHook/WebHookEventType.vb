@@ -21,6 +21,8 @@ Public Enum WebHookEventType
 	OnCaseCreated
 	OnCaseUpdated
 	OnCaseDiscarded
+	OnCaseArchived
+	OnCaseUnarchived
 	OnCaseLast = 999
 
 	OnDocumentFirst = 1000
@@ -32,6 +34,12 @@ Public Enum WebHookEventType
 	OnDocumentDiscarded
 	OnDocumentTrashed
 	OnFormSigned
+	OnDocumentArchived
+	OnDocumentUnarchived
+	OnDocumentVersionCreated
+	OnDocumentVersionModified
+	OnDocumentCheckedOut
+	OnDocumentCheckedIn
 	OnDocumentLast = 1999
 
 	OnPersonFirst = 2000
