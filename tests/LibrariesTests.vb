@@ -25,4 +25,39 @@ Public Class LibrariesTests
         Assert.False(converter.ConvertToTiff(unknown, TempFile(".tiff")))
     End Sub
 
+    <Fact>
+    Public Sub DnoLinkDescribesTheItemToOpen()
+        Dim link = Gartania.EmailHelperFunctions.DnoLink.CreateDno(CInt(GartaNia.Fundamentals.Enums.TableId.Document), "D-1", GartaNia.Fundamentals.Enums.TypeDNOShortcutAction.Locate, 5)
+        Dim item = CType(link.SelectSingleNode("/gartania/item"), Xml.XmlElement)
+        Assert.Equal("D-1", item.GetAttribute("number"))
+        Assert.Equal("5", item.GetAttribute("recordId"))
+        Assert.Equal("locate", item.GetAttribute("action"))
+        Assert.False(item.HasAttribute("selectTab"))
+    End Sub
+
+    <Fact>
+    Public Sub CvrQueriesAreBuiltAndNumbersChecked()
+        Dim query = New JSON_functions.JsonModel.CVR.CVRAPiRequestModel(JSON_functions.JsonModel.CVR.RequestType.CVR, "11223344").Serialize()
+        Assert.Contains("""term"":{""Vrvirksomhed.cvrNummer"":""11223344""}", query)
+        Assert.True(Gartania.CVRApi.CVRApiFunctions.CVR_String_CheckValid("12345678"))
+        Assert.False(Gartania.CVRApi.CVRApiFunctions.CVR_String_CheckValid("1234"))
+        Assert.False(Gartania.CVRApi.CVRApiFunctions.CVR_String_CheckValid("abc"))
+    End Sub
+
+    <Fact>
+    Public Sub SigningAccountIsCreatedWithTheAccessKey()
+        Dim sent As Loopback.Request = Nothing
+        Dim url = Loopback.Serve(1, Function(request)
+                                        sent = request
+                                        Return New Loopback.Reply With {.Body = System.Text.Encoding.UTF8.GetBytes(If(request.Headers("apikey") = "access-key", request.Body, "{}"))}
+                                    End Function)
+        Dim answer = SigningServer.Account.CreateAccount(url & "/", "gartania", "access-key", Guid.NewGuid(), "42", "Test")
+        Dim parts = answer.Split({"|||"}, StringSplitOptions.None)
+        Assert.Equal(url & "/gartania/accounts", parts(1))
+        Assert.StartsWith("POST /gartania/accounts ", sent.Line)
+        Dim account = Newtonsoft.Json.Linq.JObject.Parse(parts(0))
+        Assert.Equal(42, CInt(account("Account")))
+        Assert.Equal(10, CInt(account("Credits")))
+    End Sub
+
 End Class

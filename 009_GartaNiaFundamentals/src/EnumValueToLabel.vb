@@ -2372,6 +2372,22 @@ Public Class EnumValueToLabel
                 Return "onCaseConversationUpdated"
             Case Model.WebHook.WebHookEventType.OnCaseConversationDeleted
                 Return "onCaseConversationDeleted"
+            Case Model.WebHook.WebHookEventType.OnCaseArchived
+                Return "onCaseArchived"
+            Case Model.WebHook.WebHookEventType.OnCaseUnarchived
+                Return "onCaseUnarchived"
+            Case Model.WebHook.WebHookEventType.OnDocumentArchived
+                Return "onDocumentArchived"
+            Case Model.WebHook.WebHookEventType.OnDocumentUnarchived
+                Return "onDocumentUnarchived"
+            Case Model.WebHook.WebHookEventType.OnDocumentVersionCreated
+                Return "onDocumentVersionCreated"
+            Case Model.WebHook.WebHookEventType.OnDocumentVersionModified
+                Return "onDocumentVersionModified"
+            Case Model.WebHook.WebHookEventType.OnDocumentCheckedOut
+                Return "onDocumentCheckedOut"
+            Case Model.WebHook.WebHookEventType.OnDocumentCheckedIn
+                Return "onDocumentCheckedIn"
             Case Else
                 Return String.Empty
         End Select

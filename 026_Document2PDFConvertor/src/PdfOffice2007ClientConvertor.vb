@@ -115,7 +115,7 @@ Public Class PdfOffice2007ClientConvertor
         ' When no logged user is used, the requested version is checked out and converted from
         ' CheckOutPath. Otherwise it is written into a fresh subfolder first.
         If Not loggedUserUsed Then
-            If showDocumentTypeVersion = DocumentVersion.ShowDocumentTypeVersion.ActiveVersion Then
+            If showDocumentTypeVersion = DocumentVersion.ShowDocumentTypeVersion.ShowLastPublish Then
 
                 document.ShowActiveVersion(True, GartaNia.Fundamentals.Model.Document.PathType.CheckOut, Nothing, Nothing, "", False)
             Else
@@ -130,9 +130,9 @@ Public Class PdfOffice2007ClientConvertor
             ' Reassigning the parameter only feeds FilePath below. Me.DestinationFileName already
             ' holds the caller's value from the start of this constructor, so the output path is
             ' unchanged.
-            destinationFileName = document.GetFileName(GartaNia.Fundamentals.Model.Document.PathType.ReadOnlyFiles, document.ActiveVersion.Version, License, "", "", False)
+            destinationFileName = document.GetFileName(GartaNia.Fundamentals.Model.Document.PathType.ReadOnlyPublished, document.ActiveVersion.Version, License, "", "", False)
             Dim FilePath As String = System.IO.Path.Combine(SubFolder, destinationFileName)
-            If showDocumentTypeVersion = DocumentVersion.ShowDocumentTypeVersion.ActiveVersion Then
+            If showDocumentTypeVersion = DocumentVersion.ShowDocumentTypeVersion.ShowLastPublish Then
                 document.ShowActiveVersion(True, GartaNia.Fundamentals.Model.Document.PathType.CheckOut, showProgress, Nothing, FilePath, False)
             Else
                 document.ShowDraftVersion(showProgress, FilePath, True)

@@ -109,7 +109,7 @@ Public Class AgendaCommitteeUserCache
         Dim committeeUserList As GartaNiaObjectList(Of Users.User) = LoadByCommitteeId(provider, committeeId)
         If committeeUserList IsNot Nothing AndAlso committeeUserList.Count > 0 Then
             For Each committeeUser In committeeUserList
-                If GartaNia.Functions.Permission.AgendaPemissionCache.CheckAgendaPermission(provider, committeeUser.UserId, committeeId, GartaNia.Fundamentals.Enums.[Function].AgendaComiteeSeeOwnCommittee) Then
+                If GartaNia.Functions.Permission.AgendaPemissionCache.CheckAgendaPermission(provider, committeeUser.UserId, committeeId, GartaNia.Fundamentals.Enums.[Function].Agenda_Committees_SeeCommittee) Then
                     result.Add(committeeUser)
                 End If
             Next

@@ -153,7 +153,7 @@ Public Class CommonHelper
     Public Shared Function GetDocumentGarretraString(versionId As Integer, versionGuid As String, Optional dnApiUserId As Integer = 0, Optional fromDnApi As Boolean = False) As String
 
         ' The setting is applied with AddMinutes below, so its value counts as minutes.
-        Dim expireAfterSeconds As Integer = CType(Settings.AllSettings(SettingEnum.DocumentLinkGarretraTimeInMinutes).Value, IntegerValue).Value
+        Dim expireAfterSeconds As Integer = CType(Settings.AllSettings(SettingEnum.DocumentLinkGarretraTimeInMinutes).Value, IntegerValue).Value(Fundamentals.Model.Setting.TypeSetting.UserSetting)
 
         Dim documentVersionId As Integer = versionId
         Dim encoder As ScryptEncoder = New ScryptEncoder()

@@ -36,7 +36,7 @@ Public Class DependencyCache
         Case NodeType.DocumentFormat : bRet = DocumentFormat.InUse(provider, name)
         Case NodeType.FileType : bRet = Fundamentals.Model.FileType.InUse(provider, id)
         Case NodeType.FileTypeFolder : bRet = FileTypeFolder.InUse(provider, id)
-        Case NodeType.NumberSeries : bRet = NumberSeries.InUse(provider, id)
+        Case NodeType.NumberSeries : bRet = NumberSeries.IsUse(provider, id)
         Case NodeType.Label : bRet = Localization.Label.InUse(provider, name)
         Case NodeType.Property : bRet = MicrosoftOfficeProperty.PropertyProfile.InUse(provider, id)
         Case NodeType.Dashboard : bRet = Notification.GeneralNotificationLink.InUse(provider, id)
@@ -72,7 +72,7 @@ Public Class DependencyCache
         Case NodeType.NoteType : bRet = Fundamentals.Model.NoteType.InUse(provider, id)
         Case NodeType.DocumentFlowType : bRet = DocumentFlowType.InUse(provider, id)
         Case NodeType.AgendaFunction : bRet = Fundamentals.Model.Agenda.AgendaFunction.InUse(provider, id)
-        Case NodeType.SignerRoleType : bRet = Signing.SignerRoleType.InUse(provider, id)
+        Case NodeType.SignerRoleType : bRet = Fundamentals.Model.Signing.SignerRoleType.InUse(provider, id)
 
         ' Types without a check throw instead of being reported as not in use.
         Case Else : Throw New Exception("Not implemented InUse")

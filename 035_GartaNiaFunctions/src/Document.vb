@@ -182,7 +182,7 @@ Public Class Document
     Public Shared Function GenerateDocumentURL(provider As Providers.WebService.Provider, documentID As Integer, isShortCut As Boolean, Optional intoHTMLTag As Boolean = False, Optional forPDF As Boolean = False) As String
         Dim document As Model.Document = Model.Document.LoadById(provider, documentID)
         Dim documentNumber As String = document.Number
-        Dim WebSiteBaseUrlSetting As String = Settings.AllSettings(Setting.SettingEnum.WebSiteBaseUrl).Value.ValueString
+        Dim WebSiteBaseUrlSetting As String = Settings.AllSettings(Fundamentals.Model.Setting.SettingEnum.WebSiteBaseUrl).Value.ValueString(Fundamentals.Model.Setting.TypeSetting.AdminSetting)
         ' In Visual Basic, comparing Nothing with "" is True, so an unset base URL also
         ' returns "". The document has already been loaded at this point, even though the
         ' result is empty.
@@ -216,7 +216,7 @@ Public Class Document
     Public Shared Function GenerateDocumentPortalLocatorURL(provider As Providers.WebService.Provider, documentID As Integer, Optional intoHTMLTag As Boolean = False) As String
         Dim document As Model.Document = Model.Document.LoadById(provider, documentID)
         Dim documentNumber As String = document.Number
-        Dim WebSiteBaseUrlSetting As String = Settings.AllSettings(Setting.SettingEnum.WebSiteBaseUrl).Value.ValueString
+        Dim WebSiteBaseUrlSetting As String = Settings.AllSettings(Fundamentals.Model.Setting.SettingEnum.WebSiteBaseUrl).Value.ValueString(Fundamentals.Model.Setting.TypeSetting.AdminSetting)
         If (WebSiteBaseUrlSetting = "" OrElse WebSiteBaseUrlSetting Is Nothing) Then Return ""
         Dim url As String = WebSiteBaseUrlSetting.Trim("/"c) & "/document/" & documentNumber.Trim & "/locate"
 
@@ -367,10 +367,10 @@ Public Class Document
         ' empty Case does not return. NoRestriction and any other value leave the title as it
         ' is.
         Select Case uniqueDocumentTitlesSetting
-            Case Model.Setting.SettingDropDownItemNew.UniqueDocumentTitleOptionWithExtension
+            Case Model.Setting.SettingDropDownItemNew.UniqueDocumentTitles_MustBeUniqueTitlesAndExtensionCombined
                 'unique - document names can be the same if extensions differ
-            Case Model.Setting.SettingDropDownItemNew.UniqueDocumentTitleOptionWithoutExtension
-            Case Model.Setting.SettingDropDownItemNew.UniqueDocumentTitleOptionNoRestriction
+            Case Model.Setting.SettingDropDownItemNew.UniqueDocumentTitles_MustBeUnique
+            Case Model.Setting.SettingDropDownItemNew.UniqueDocumentTitles_CanBeEqual
                 Return
             Case Else
                 Return
@@ -379,7 +379,7 @@ Public Class Document
         ' In the WithoutExtension mode the extension stays empty, so titles are compared
         ' without it.
         Dim extension = ""
-        If uniqueDocumentTitlesSetting = Model.Setting.SettingDropDownItemNew.UniqueDocumentTitleOptionWithExtension Then
+        If uniqueDocumentTitlesSetting = Model.Setting.SettingDropDownItemNew.UniqueDocumentTitles_MustBeUniqueTitlesAndExtensionCombined Then
             'unique - document names can be the same if extension differ
             extension = document.Extension
         End If

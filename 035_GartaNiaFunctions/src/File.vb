@@ -48,7 +48,7 @@ Public Class File
     Public Shared Function GenerateFilePortalLocatorURL(provider As Fundamentals.Model.Providers.WebService.Provider, fileID As Integer, Optional intoHTMLTag As Boolean = False) As String
         Dim documentPortalLocatorURL As String
         Dim filenumber As String = Fundamentals.Model.File.LoadById(provider, fileID, False, False, True, True, False, False).Number
-        Dim documentportalSettingsURL As String = Fundamentals.Model.Settings.AllSettings(Fundamentals.Model.Setting.SettingEnum.Document_Number_FolderName).Value.ValueString
+        Dim documentportalSettingsURL As String = Fundamentals.Model.Settings.AllSettings(Fundamentals.Model.Setting.SettingEnum.Document_Number_FolderName).Value.ValueString(Fundamentals.Model.Setting.TypeSetting.AdminSetting)
         If documentportalSettingsURL = "" OrElse documentportalSettingsURL Is Nothing Then
             Return ""
         End If
@@ -1041,9 +1041,9 @@ Public Class File
         Dim settingImportedFileDate As Fundamentals.Model.Setting.DropDownValueNew = Settings.AllSettings(setting).Value
 
 
-        If settingImportedFileDate.Value = 10039 Then
+        If settingImportedFileDate.Value(Fundamentals.Model.Setting.TypeSetting.UserSetting) = 10039 Then
             importedFileDate = New FileInfo(fullPath).CreationTime
-        ElseIf settingImportedFileDate.Value = 10047 Then
+        ElseIf settingImportedFileDate.Value(Fundamentals.Model.Setting.TypeSetting.UserSetting) = 10047 Then
             importedFileDate = New FileInfo(fullPath).LastWriteTime
         End If
 

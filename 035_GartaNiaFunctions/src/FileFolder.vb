@@ -11,7 +11,7 @@ Public Class FileFolder
         Dim folder As GartaNia.Fundamentals.Model.FileFolder = GartaNia.Fundamentals.Model.FileFolder.LoadById(provider, fileFolderID, False)
 
         Dim fileFolderIDStr As String = folder.Id.ToString
-        Dim companyPortalBaseURL As String = Settings.AllSettings(Setting.SettingEnum.CompanyPortalBaseURL).Value.ValueString
+        Dim companyPortalBaseURL As String = Settings.AllSettings(Fundamentals.Model.Setting.SettingEnum.CompanyPortalBaseURL).Value.ValueString(Fundamentals.Model.Setting.TypeSetting.AdminSetting)
         If companyPortalBaseURL = "" OrElse companyPortalBaseURL Is Nothing Then
             Return ""
         End If

@@ -373,11 +373,11 @@ Public Class FileUploadInfo
             ' recompute the version numbers.
             If IsExistingDocument AndAlso _UpdateVersionType = CType(-1, UpdateVersionType) Then
                 If DocumentVersionUpdateInfo.PublishDocumentPermission Then
-                    _UpdateVersionType = GartaNia.Fundamentals.Enums.UpdateVersionType.AsPublishedDocument
+                    _UpdateVersionType = GartaNia.Fundamentals.Enums.UpdateVersionType.PublishVersion
                 ElseIf DocumentVersionUpdateInfo.DraftDocumentPermission Then
-                    _UpdateVersionType = GartaNia.Fundamentals.Enums.UpdateVersionType.AsDraft
+                    _UpdateVersionType = GartaNia.Fundamentals.Enums.UpdateVersionType.DraftVersion
                 Else
-                    _UpdateVersionType = GartaNia.Fundamentals.Enums.UpdateVersionType.AsNewDocument
+                    _UpdateVersionType = GartaNia.Fundamentals.Enums.UpdateVersionType.NewDocument
                 End If
             End If
         End Set
@@ -393,14 +393,14 @@ Public Class FileUploadInfo
                 If IsExistingDocument Then
 
                     If DocumentVersionUpdateInfo.PublishDocumentPermission Then
-                        _UpdateVersionType = GartaNia.Fundamentals.Enums.UpdateVersionType.AsPublishedDocument
+                        _UpdateVersionType = GartaNia.Fundamentals.Enums.UpdateVersionType.PublishVersion
                     ElseIf DocumentVersionUpdateInfo.DraftDocumentPermission Then
-                        _UpdateVersionType = GartaNia.Fundamentals.Enums.UpdateVersionType.AsDraft
+                        _UpdateVersionType = GartaNia.Fundamentals.Enums.UpdateVersionType.DraftVersion
                     Else
-                        _UpdateVersionType = GartaNia.Fundamentals.Enums.UpdateVersionType.AsNewDocument
+                        _UpdateVersionType = GartaNia.Fundamentals.Enums.UpdateVersionType.NewDocument
                     End If
                 Else
-                    _UpdateVersionType = GartaNia.Fundamentals.Enums.UpdateVersionType.AsNewDocument
+                    _UpdateVersionType = GartaNia.Fundamentals.Enums.UpdateVersionType.NewDocument
                 End If
             End If
             Return _UpdateVersionType
@@ -464,20 +464,20 @@ Public Class FileUploadInfo
     ''' 3.0. Other combinations leave both numbers as they were.
     ''' </summary>
     Public Sub UpdateVersions()
-        If UpdateVersionType = GartaNia.Fundamentals.Enums.UpdateVersionType.AsNewDocument Then
+        If UpdateVersionType = GartaNia.Fundamentals.Enums.UpdateVersionType.NewDocument Then
             ' A CreateDocumentType other than Draft or Published leaves the numbers untouched.
             If CreateDocumentType = GartaNia.Fundamentals.Enums.CreateDocumentType.Draft Then
                 MajorVersion = 0
                 MinorVersion = 1
-            ElseIf CreateDocumentType = GartaNia.Fundamentals.Enums.CreateDocumentType.Published Then
+            ElseIf CreateDocumentType = GartaNia.Fundamentals.Enums.CreateDocumentType.Publish Then
                 MajorVersion = 1
                 MinorVersion = 0
             End If
         ElseIf ValidForVersionUpdate Then
-            If UpdateVersionType = GartaNia.Fundamentals.Enums.UpdateVersionType.AsDraft Then
+            If UpdateVersionType = GartaNia.Fundamentals.Enums.UpdateVersionType.DraftVersion Then
                 MajorVersion = DocumentVersionUpdateInfo.MajorVersion
                 MinorVersion = DocumentVersionUpdateInfo.MinorVersion + 1
-            ElseIf UpdateVersionType = GartaNia.Fundamentals.Enums.UpdateVersionType.AsPublishedDocument Then
+            ElseIf UpdateVersionType = GartaNia.Fundamentals.Enums.UpdateVersionType.PublishVersion Then
                 MajorVersion = DocumentVersionUpdateInfo.MajorVersion + 1
                 MinorVersion = 0
             End If

@@ -26,7 +26,7 @@ Public Class GartaniaDrive
         If reloadSetting Then _WatchFolderPath = String.Empty
         If Not String.IsNullOrEmpty(_WatchFolderPath) Then Return _WatchFolderPath
 
-        _WatchFolderPath = Settings.AllSettings(SettingEnum.WatchFolderPath).Value.ValueString()
+        _WatchFolderPath = Settings.AllSettings(SettingEnum.WatchFolderPath).Value.ValueString(Fundamentals.Model.Setting.TypeSetting.AdminSetting)
         ' An empty setting is not cached, so it is read again on every call.
         If String.IsNullOrEmpty(_WatchFolderPath) Then Return _WatchFolderPath
         ' This placeholder is case sensitive, while [account] is matched in any case.

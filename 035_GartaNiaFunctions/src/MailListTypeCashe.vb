@@ -32,7 +32,7 @@ Public Class MailListTypeCashe
 			If SharedProvider Is Nothing = False _
 			 AndAlso _CasheList Is Nothing = True _
 			AndAlso _WasLoaded = False Then
-				_CasheList = MailListType.LoadAll(SharedProvider, MailListType.CheckPermission.List, False)
+				_CasheList = MailListType.LoadAll(SharedProvider, MailListType.CheckPermission.Read, False)
 				_WasLoaded = True
 
 				Dim Count As Integer

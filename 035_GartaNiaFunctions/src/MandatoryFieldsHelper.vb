@@ -176,7 +176,7 @@ Public Class MandatoryFieldsHelper
                             ' The mail list counts as mandatory only when its content may be
                             ' edited and at least one mail list type grants write permission.
                             If XamlControl.BuiltInField = BuiltInField.MailListField AndAlso MailList_CanEditFieldContent Then
-                                If MailListType.AnyExists(Me.Provider, MailListType.CheckPermission.Write) Then
+                                If MailListType.AnyExists(Me.Provider, MailListType.CheckPermission.Distribute) Then
                                     MandatoryFieldsListNewDesigner.Add(XamlControl)
                                 End If
                             End If
@@ -314,7 +314,7 @@ Public Class MandatoryFieldsHelper
                                 ' The control may have been listed without a Document, but here
                                 ' the document type's flag still decides. Direction fails only
                                 ' when the flag is set and the direction is None.
-                                If document.DocumentType.IsDocumentDirectionMandatory AndAlso document.DocumentDirection = DocumentDirection.None Then
+                                If document.DocumentType.IsDocumentDirectionMandatory AndAlso document.DocumentDirection = Fundamentals.Enums.DocumentDirection.None Then
                                     response = False
                                 End If
                             End If
@@ -354,7 +354,7 @@ Public Class MandatoryFieldsHelper
     End Function
 
     Private Function ExistDefaultValue(mandatoryField As GartaNia.Fundamentals.Objects.Designer.Xaml.XamlControl) As Boolean
-        If TypeOf mandatoryField Is GartaNia.Fundamentals.Objects.Designer.Xaml.DateTimePicker AndAlso DirectCast(mandatoryField, GartaNia.Fundamentals.Objects.Designer.Xaml.DateTimePicker).DefaultValueType <> DefaultDate.Empty Then
+        If TypeOf mandatoryField Is GartaNia.Fundamentals.Objects.Designer.Xaml.DateTimePicker AndAlso DirectCast(mandatoryField, GartaNia.Fundamentals.Objects.Designer.Xaml.DateTimePicker).DefaultValueType <> DefaultDate.NotSet Then
             Return True
         End If
 
@@ -368,7 +368,7 @@ Public Class MandatoryFieldsHelper
     ''' </summary>
     Private Function ExistDefaultValue(mandatoryField As XamlControl) As Boolean
         If TypeOf mandatoryField Is DateTimePicker Then
-            If DirectCast(mandatoryField, DateTimePicker).DefaultValueType <> DefaultDate.Empty Then Return True
+            If DirectCast(mandatoryField, DateTimePicker).DefaultValueType <> DefaultDate.NotSet Then Return True
         ElseIf TypeOf mandatoryField Is [Integer] Then
             If DirectCast(mandatoryField, [Integer]).DefaultValue Then Return True
         ElseIf TypeOf mandatoryField Is [Double] Then
@@ -415,7 +415,7 @@ Public Class MandatoryFieldsHelper
                 Dim dateField = DirectCast(xamlControl, DateTimePicker)
                 ' Hvis datoen har en defaultValue, og ikke er tom i metaformen, så både vises og lagres den dagsdato brukeren valgte da dokumentet ble arkivert
 
-                If dateField.DefaultValueType <> DefaultDate.Empty Then
+                If dateField.DefaultValueType <> DefaultDate.NotSet Then
                     Dim fieldInCustomData = False
                     For i = 0 To xmlParent.ChildNodes.Count - 1
 
@@ -517,7 +517,7 @@ Public Class MandatoryFieldsHelper
     ''' controls are missing. Returns False without logging when there are no parts to save.
     ''' Otherwise the decision is left to Part.
     ''' </summary>
-    Public Function GetNecessityAskAboutCopyPartsToParentFile(document As Document, partsForSave As GartaNiaObjectList(Of Part)) As Boolean
+    Public Function GetNecessityAskAboutCopyPartsToParentFile(document As Fundamentals.Model.Document, partsForSave As GartaNiaObjectList(Of Part)) As Boolean
         If document Is Nothing OrElse document.FileId <= 0 Then
             Dim errorMessage = "Null reference of document in method GetNecessityAskAboutCopyPartsToParentFile"
             If document IsNot Nothing Then errorMessage += vbNewLine & $"document.FileId: {document.FileId}"

@@ -35,7 +35,7 @@ Public Class NodeHelper
     Public Shared Function CanCreateFileShortcutAt(sourceNode As Fundamentals.Model.Nodes.NodeBase, initialNode As Fundamentals.Model.Nodes.NodeBase) As Boolean
         Dim isValidNodeType As Boolean = False
         If sourceNode.Id <> initialNode.Parent OrElse sourceNode.NodeType <> initialNode.ParentNodeType Then
-            If (TypeOf sourceNode Is Fundamentals.Model.Nodes.FileFolder AndAlso CType(sourceNode, Fundamentals.Model.Nodes.FileFolder).FolderType = Fundamentals.Model.FileFolder.FolderTypes.Normal) OrElse
+            If (TypeOf sourceNode Is Fundamentals.Model.Nodes.FileFolder AndAlso CType(sourceNode, Fundamentals.Model.Nodes.FileFolder).FolderType = Fundamentals.Model.FileFolder.FolderTypes.Regular) OrElse
                 (TypeOf sourceNode Is Fundamentals.Model.Nodes.File AndAlso sourceNode.Id <> initialNode.Id) OrElse
                 (TypeOf sourceNode Is Fundamentals.Model.Nodes.OU AndAlso sourceNode.Id <> 1) OrElse
                 (TypeOf sourceNode Is Fundamentals.Model.Nodes.OUFolder) Then
@@ -130,7 +130,7 @@ Public Class NodeHelper
                 result = result AndAlso Not folder.ParentFileIsLocked
                 ' A Mail folder accepts the document only when its extension is an email
                 ' extension, e.g. a non-email file in a Mail folder gives False.
-                result = result AndAlso (folder.FolderType = Fundamentals.Model.FileFolder.FolderTypes.Normal OrElse (folder.FolderType = Fundamentals.Model.FileFolder.FolderTypes.Mail AndAlso Gartania.StringHelperFunctions.ExtensionHelper.IsExtensionEmail(source.Extension)))
+                result = result AndAlso (folder.FolderType = Fundamentals.Model.FileFolder.FolderTypes.Regular OrElse (folder.FolderType = Fundamentals.Model.FileFolder.FolderTypes.Email AndAlso Gartania.StringHelperFunctions.ExtensionHelper.IsExtensionEmail(source.Extension)))
             Case Else
                 Return False
         End Select
@@ -163,7 +163,7 @@ Public Class NodeHelper
             Case Enums.NodeType.FileFolder
                 Dim folder = DirectCast(destination, Fundamentals.Model.Nodes.FileFolder)
                 result = result AndAlso Not folder.ParentFileIsLocked AndAlso Not folder.IsParentFileGeneralArchive
-                result = result AndAlso folder.FolderType = Fundamentals.Model.FileFolder.FolderTypes.Normal
+                result = result AndAlso folder.FolderType = Fundamentals.Model.FileFolder.FolderTypes.Regular
             Case Else
                 Return False
         End Select

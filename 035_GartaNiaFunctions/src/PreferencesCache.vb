@@ -102,7 +102,7 @@ Public Class PreferencesCache
     Public Shared Function GetSearchPreferences() As GartaNiaObjectList(Of SearchUserPreferences)
         Dim result As GartaNiaObjectList(Of SearchUserPreferences) = New GartaNiaObjectList(Of SearchUserPreferences)
 
-        Dim list As GartaNiaObjectList(Of UserPreferences) = GetPreferencesListByType(UserPreferencesEnum.Search)
+        Dim list As GartaNiaObjectList(Of UserPreferences) = GetPreferencesListByType(UserPreferencesEnum.SearchPreferences)
         If Not list Is Nothing AndAlso list.Count > 0 Then
             For Each item As UserPreferences In list
                 ' Each item is narrowed to SearchUserPreferences; an item of another subtype would
@@ -117,7 +117,7 @@ Public Class PreferencesCache
     Public Shared Function GetAddressBookSearchPreferences() As GartaNiaObjectList(Of AddressBookSearchUserPreferences)
         Dim result As GartaNiaObjectList(Of AddressBookSearchUserPreferences) = New GartaNiaObjectList(Of AddressBookSearchUserPreferences)
 
-        Dim list As GartaNiaObjectList(Of UserPreferences) = GetPreferencesListByType(UserPreferencesEnum.AddressBookSearch)
+        Dim list As GartaNiaObjectList(Of UserPreferences) = GetPreferencesListByType(UserPreferencesEnum.AddressBookSearchPreferences)
         If Not list Is Nothing AndAlso list.Count > 0 Then
             For Each item As UserPreferences In list
                 result.Add(item)
@@ -133,12 +133,12 @@ Public Class PreferencesCache
 
         ' Настраиваем нужные параметры
         Select Case type
-            Case UserPreferencesEnum.AddressBook
+            Case UserPreferencesEnum.AddressBookPreferences
                 ' The narrowing assignment requires Create to return the subtype that matches the
                 ' type.
                 Dim prefs As AddressBookUserPreferences = result
-                prefs.FilterOption = AddressBookUserPreferences.FilterOptions.Contact
-            Case UserPreferencesEnum.SearchMailList
+                prefs.FilterOption = AddressBookUserPreferences.FilterOptions.Both
+            Case UserPreferencesEnum.SearchMailListPreferences
                 Dim prefs As SearchMailListUserPreferences = result
                 ' Today has no time part, so the default range covers only the current day.
                 prefs.DateFrom = Today

@@ -25,10 +25,10 @@ Public Class Search
             Case CalledFrom.Addin
                 ' Only the setting value 10018 skips fuzzy search. Any other value falls
                 ' through to False.
-                If CInt(GartaNia.Fundamentals.Model.Settings.AllSettings(Setting.SettingEnum.AddInUseFuzzySearchNew).Value.Value) = 10018 Then Return True
+                If CInt(GartaNia.Fundamentals.Model.Settings.AllSettings(Setting.SettingEnum.AddInUseFuzzySearchNew).Value.Value(Fundamentals.Model.Setting.TypeSetting.AdminSetting)) = 10018 Then Return True
 
             Case CalledFrom.ABQuickSearch
-                If CInt(GartaNia.Fundamentals.Model.Settings.AllSettings(Setting.SettingEnum.ABQuickSearchuseFuzzySearchNew).Value.Value) = 10018 Then Return True
+                If CInt(GartaNia.Fundamentals.Model.Settings.AllSettings(Setting.SettingEnum.ABQuickSearchuseFuzzySearchNew).Value.Value(Fundamentals.Model.Setting.TypeSetting.AdminSetting)) = 10018 Then Return True
         End Select
 
         Return False

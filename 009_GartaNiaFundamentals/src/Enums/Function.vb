@@ -521,6 +521,13 @@ Namespace Enums
 
         ' Signing inviatation
         <Label("@Function_ManageSigningEnvelopes"), DescriptionItem("@Function_ManageSigningEnvelopesDescription"), FunctionGroup("@general_functions")> General_ManageSigningEnvelopes = 77000
+        ' Further members that callers use (035), numbered after the last block.
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")> ShortcutRead = 78000
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")> ShortcutChange = 78001
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")> ShortcutDelete = 78002
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")> SeeMeeting = 78100
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")> REVOLVINGMETAFORM_FIELD_SEE = 78200
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")> REVOLVINGMETAFORM_FIELD_EDIT = 78201
     End Enum
 
 End Namespace

@@ -16,5 +16,11 @@ Public Enum OfflineState
 	DoneWait = 8
 	NotCheckedIn = 9
 	VersionWait = 10
+	NotSupported = 11
+	Offline = 12
+	OfflineUnuploadedSynced = 13
+	OfflineUnuploadedUnsynced = 14
+	OfflineUploaded = 15
+	Undefined = 16
 End Enum
 End Namespace

@@ -34,6 +34,11 @@ Namespace Global.GartaNia.StringHelperFunctions
             Return GartaNia.Fundamentals.Functions.String.CutLongFileName(fileName)
         End Function
 
+        <Extension>
+        Public Function CutLongFileName(ByVal fileName As String, ByVal maxLength As Integer) As String
+            Return GartaNia.Fundamentals.Functions.String.CutLongFileName(fileName, maxLength)
+        End Function
+
         ''' <summary>
         ''' Replaces the characters a file name cannot hold with "_", or removes them when
         ''' replaceWithUnderscore is False. The caller's variable gets the result too.

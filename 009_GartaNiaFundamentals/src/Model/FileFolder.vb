@@ -29,6 +29,8 @@ Namespace Model
             ' Names callers use: Generic is the regular folder, Undefined no type at all.
             Generic = Regular
             Undefined = -1
+            Activities = 6
+            Appointments = 7
         End Enum
 
         Public Shared UploadedDocumentsSystemFolderName As String = "Uploaded documents"

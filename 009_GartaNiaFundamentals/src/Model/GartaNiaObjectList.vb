@@ -8,7 +8,7 @@ Namespace Model
     ''' Layout: one element (named by the caller, or "list") holding one child per item; objects
     ''' write their own element, plain values are written as &lt;TypeName&gt;value&lt;/TypeName&gt;.
     ''' </summary>
-    Public Class GartaNiaObjectList(Of T)
+    Partial Public Class GartaNiaObjectList(Of T)
         Inherits List(Of T)
 
         Public Const DEFAULT_ELEMENT_NAME As String = "list"

@@ -39,7 +39,7 @@ Namespace Agenda
         Public Function IsAgendaTemplateInUse(agendaTemplate As Fundamentals.Model.Document) As Boolean
             If agendaTemplate Is Nothing Then
                 Return False
-            ElseIf Not agendaTemplate.ParentType = CommonEnums.DocumentParentType.Agenda Then
+            ElseIf Not agendaTemplate.ParentType = Fundamentals.Enums.NodeType.Agenda Then
                 Return False
             Else
                 Return Me.IsAgendaTemplateInUse(agendaTemplate.Id)
@@ -100,10 +100,10 @@ Namespace Agenda
             'Check if used in Settings (IdList)
             Dim mySetting As Fundamentals.Model.Setting.Setting = Fundamentals.Model.Settings.AllSettings(settingId)
             ' A missing setting or an empty value means not used by that setting.
-            If mySetting IsNot Nothing AndAlso mySetting.Value IsNot Nothing AndAlso Not String.IsNullOrEmpty(mySetting.Value.ValueString(Fundamentals.Model.Setting.TypeSetting.Normal, False)) Then
+            If mySetting IsNot Nothing AndAlso mySetting.Value IsNot Nothing AndAlso Not String.IsNullOrEmpty(mySetting.Value.ValueString(Fundamentals.Model.Setting.TypeSetting.AdminSetting, False)) Then
                 ' The value must be integer text, since CInt throws on non-numeric text. For
                 ' example, a value of "42" matches only template id 42.
-                Return agendaTemplateId = CInt(mySetting.Value.ValueString(Fundamentals.Model.Setting.TypeSetting.Normal, False))
+                Return agendaTemplateId = CInt(mySetting.Value.ValueString(Fundamentals.Model.Setting.TypeSetting.AdminSetting, False))
             End If
 
             Return result

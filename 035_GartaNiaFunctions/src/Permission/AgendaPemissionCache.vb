@@ -26,8 +26,8 @@ Public Class AgendaPemissionCache
 
 	Public Function CheckAgendaPermission(userId As Integer, committeeId As Integer, functionId As Fundamentals.Enums.Function) As Boolean
 		' These two values are decided before any cache is read.
-		If functionId = Fundamentals.Enums.Function.NoValue Then Return True
-		If functionId = Fundamentals.Enums.Function.HasNoPermission Then Return False
+		If functionId = Fundamentals.Enums.Function.NotDefined Then Return True
+		If functionId = Fundamentals.Enums.Function.ForbiddenWithoutCheck Then Return False
 		CheckClearCache()
 
 		Dim relationKey As String = userId.ToString & "_" & committeeId.ToString
@@ -89,9 +89,9 @@ Public Class AgendaPemissionCache
 		' The key is the member id alone, so the Permission loaded with the first committeeId is
 		' reused for that member.
 		If MembersPermissionsCache.ContainsKey(memberId) Then
-			Return CType(MembersPermissionsCache(memberId), Fundamentals.Model.Permission.Permission).HasPermission(functionId)
+			Return CType(MembersPermissionsCache(memberId), Fundamentals.Model.Permission.PermissionHashTable).HasPermission(functionId)
 		Else
-			Dim permissionData As Fundamentals.Model.Permission.Permission = New Fundamentals.Model.Permission.Permission(Provider, Fundamentals.Enums.TableId.AgendaCommitteeMember, committeeId, memberId, Nothing)
+			Dim permissionData As Fundamentals.Model.Permission.PermissionHashTable = Fundamentals.Model.Permission.Permission.LoadPermission(Provider, Fundamentals.Enums.TableId.AgendaCommitteeMember, committeeId, memberId)
 			If Not permissionData Is Nothing Then
 				If Not MembersPermissionsCache.ContainsKey(memberId) Then
 					MembersPermissionsCache.Add(memberId, permissionData)

@@ -96,7 +96,7 @@ Namespace Global.JSON_functions
 
 				' Archive events need the file before the event as well. If either object is not a
 				' File, no body is built.
-				Case Model.WebHook.WebHookEventType.OnCaseArchived, Model.WebHook.WebHookEventType.OnCaseUnarchived '= 2 ,= 3
+				Case Model.WebHook.WebHookEventType.OnCaseArchived, Model.WebHook.WebHookEventType.OnCaseUnarchived '= 4 ,= 5
 					If TypeOf SenderObject Is GartaNia.Fundamentals.Model.File AndAlso TypeOf SenderObjectBeforeEvent Is GartaNia.Fundamentals.Model.File Then
 						Dim currentFile = CType(SenderObject, GartaNia.Fundamentals.Model.File)
 						Dim oldFile As GartaNia.Fundamentals.Model.File = CType(SenderObjectBeforeEvent, GartaNia.Fundamentals.Model.File)
@@ -123,26 +123,26 @@ Namespace Global.JSON_functions
 					End If
 
 			'--------------Document------------------		
-				Case Model.WebHook.WebHookEventType.OnDocumentCreated '= 1001
+				Case Model.WebHook.WebHookEventType.OnDocumentCreated '= 1005
 					If TypeOf SenderObject Is GartaNia.Fundamentals.Model.Document Then
 						Dim currentDocument = CType(SenderObject, GartaNia.Fundamentals.Model.Document)
 						jsonObject = JSON_functions.JsonModel.Document.CreateJsonModelObject(provider, currentDocument, 0)
 					End If
 				' Type change, archive and unarchive all need both documents to build a change
 				' model. Without the earlier Document there is no body.
-				Case Model.WebHook.WebHookEventType.OnDocumentPropertiesUpdated, Model.WebHook.WebHookEventType.OnDocumentArchived, Model.WebHook.WebHookEventType.OnDocumentUnarchived '1002, 1006, 1007
+				Case Model.WebHook.WebHookEventType.OnDocumentPropertiesUpdated, Model.WebHook.WebHookEventType.OnDocumentArchived, Model.WebHook.WebHookEventType.OnDocumentUnarchived '1002, 1009, 1010
 					If TypeOf SenderObject Is GartaNia.Fundamentals.Model.Document AndAlso TypeOf SenderObjectBeforeEvent Is GartaNia.Fundamentals.Model.Document Then
 						Dim newDoc As GartaNia.Fundamentals.Model.Document = CType(SenderObject, GartaNia.Fundamentals.Model.Document)
 						Dim oldDoc As GartaNia.Fundamentals.Model.Document = CType(SenderObjectBeforeEvent, GartaNia.Fundamentals.Model.Document)
 						jsonObject = JSON_functions.JsonModel.DocumentChange.CreateJsonModelObject(provider, newDoc, oldDoc, 0)
 					End If
 				' Version events expect a DocumentVersion as sender, not a Document.
-				Case Model.WebHook.WebHookEventType.OnDocumentVersionCreated, Model.WebHook.WebHookEventType.OnDocumentVersionModified '1003, 1004
+				Case Model.WebHook.WebHookEventType.OnDocumentVersionCreated, Model.WebHook.WebHookEventType.OnDocumentVersionModified '1011, 1012
 					If TypeOf SenderObject Is GartaNia.Fundamentals.Model.DocumentVersion Then
 						jsonObject = JSON_functions.JsonModel.DocumentVersion.CreateJsonModelObject(CType(SenderObject, GartaNia.Fundamentals.Model.DocumentVersion))
 					End If
 				' Check-out and check-in send the full current document, with no before state.
-				Case Model.WebHook.WebHookEventType.OnDocumentCheckedOut, Model.WebHook.WebHookEventType.OnDocumentCheckedIn '1005, 1008
+				Case Model.WebHook.WebHookEventType.OnDocumentCheckedOut, Model.WebHook.WebHookEventType.OnDocumentCheckedIn '1013, 1014
 					If TypeOf SenderObject Is GartaNia.Fundamentals.Model.Document Then
 						Dim currentDocument = CType(SenderObject, GartaNia.Fundamentals.Model.Document)
 						jsonObject = JSON_functions.JsonModel.Document.CreateJsonModelObject(provider, currentDocument, 0)

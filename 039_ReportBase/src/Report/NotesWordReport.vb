@@ -259,7 +259,7 @@ Namespace Report
                 ' the logged path is empty.
                 Dim errorDescription As String = String.Format("Debug exception 119390 - XYZ says:  FileFullPath - {0} in GenerateReport ..\\ReportBase\WordReport.vb", result) + vbCrLf + ex.ToString
                 Dim errorNumber As String = "119390_GenerateReport"
-                Log.LogException.MultipleLog(Provider, errorNumber, errorDescription, Log.ExceptionType.Error, True, 1)
+                Log.LogException.MultipleLog(Provider, errorNumber, errorDescription, Log.ExceptionType.Exception, True, 1)
             End Try
             Return result
         End Function
@@ -456,7 +456,7 @@ Namespace Report
             Catch ex As Exception
                 Dim errorDescription As String = "Debug exception 119390 in GetWordReport ..\\ReportBase\WordReport.vb" + vbCrLf + ex.ToString
                 Dim errorNumber As String = "119390_GetWordReport"
-                Log.LogException.MultipleLog(Provider, errorNumber, errorDescription, Log.ExceptionType.Error, True, 1)
+                Log.LogException.MultipleLog(Provider, errorNumber, errorDescription, Log.ExceptionType.Exception, True, 1)
             End Try
 
             ' The document is returned even after a logged exception, so the caller may save a
@@ -618,7 +618,7 @@ Namespace Report
             Catch ex As Exception
                 Dim errorDescription As String = "Debug exception 119390 in SetHeader ..\\ReportBase\NotesWordReport.vb" + vbCrLf + ex.ToString
                 Dim errorNumber As String = "119390_SetHeader"
-                Log.LogException.MultipleLog(Provider, errorNumber, errorDescription, Log.ExceptionType.Error, True, 1)
+                Log.LogException.MultipleLog(Provider, errorNumber, errorDescription, Log.ExceptionType.Exception, True, 1)
             End Try
         End Sub
 
@@ -659,7 +659,7 @@ Namespace Report
                     noteImage = note.NoteType.Icon.Image16x16
                 Else
                     Select Case note.Type
-                        Case Enums.NoteType.Regular
+                        Case Enums.NoteType.Public
                             noteImage = My.Resources.Pencil_16x16
                         Case Enums.NoteType.Favourite
                             noteImage = My.Resources.key_16x16

@@ -256,7 +256,7 @@ Namespace Report
             ' An empty folder is an error, whereas missing items or a missing file name return ""
             ' quietly.
             If String.IsNullOrEmpty(temporaryFolder) Then
-                Throw New ConversionServerConversionException(Label.GetLabel("@General_CannotCreateTemporaryDirectory"))
+                Throw New ConversionServerConversionException(GartaNia.Fundamentals.Label.GetLabel("@General_CannotCreateTemporaryDirectory"))
             End If
 
             If String.IsNullOrEmpty(temporaryFolder) Then
@@ -662,7 +662,7 @@ Namespace Report
                     Else
                         Dim ParentObjectName As String = parentDodument.GetType.Name
                         Dim exText = String.Format("DEV say: please add case to ..\ClientControls\New designer\GartaNiaControl.vb, GetParentFileOfObject for current ParentObject: ""{0}""", ParentObjectName)
-                        LogException.ThrowDebugExceptionFromClient(provider, exText)
+                        LogException.ThrowDebugExceptionFromClient(provider, exText, False)
                     End If
 
                 End If
@@ -733,11 +733,11 @@ Namespace Report
                 If parentFileOfObject Is Nothing Then
                     Return String.Empty
                 End If
-                fileNumber = Label.GetLabel("@Notes_FileNumber", parentFileOfObject.Number)
+                fileNumber = GartaNia.Fundamentals.Label.GetLabel("@Notes_FileNumber", parentFileOfObject.Number)
             ElseIf TypeOf dataObject Is GartaNia.Fundamentals.Model.File Then
                 Dim currentFile As GartaNia.Fundamentals.Model.File = dataObject
                 If Not String.IsNullOrEmpty(currentFile.Number) Then
-                    fileNumber = Label.GetLabel("@Notes_FileNumber", currentFile.Number)
+                    fileNumber = GartaNia.Fundamentals.Label.GetLabel("@Notes_FileNumber", currentFile.Number)
                 End If
                 currentFile = Nothing
             End If
@@ -746,7 +746,7 @@ Namespace Report
             If TypeOf dataObject Is GartaNia.Fundamentals.Model.Document Then
                 Dim currentDocument As GartaNia.Fundamentals.Model.Document = dataObject
                 If Not String.IsNullOrEmpty(currentDocument.Number) Then
-                    documentNumber = Label.GetLabel("@Notes_DocumentNumber", currentDocument.Number)
+                    documentNumber = GartaNia.Fundamentals.Label.GetLabel("@Notes_DocumentNumber", currentDocument.Number)
                 End If
                 currentDocument = Nothing
             End If

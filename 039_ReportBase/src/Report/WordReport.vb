@@ -249,7 +249,7 @@ Public Class WordReport
       End If
     Catch ex As Exception
       Dim msg As String = $"Debug exception 124355 - DEV says:  FileFullPath - {fileFullPath} in GenerateReport ..\\ReportBase\WordReport.vb" & vbNewLine & ex.ToString()
-      LogException.MultipleLog(Provider, "124355_GenerateReport", msg, ExceptionType.Software, True, 1)
+      LogException.MultipleLog(Provider, "124355_GenerateReport", msg, ExceptionType.Exception, True, 1)
     End Try
     Return fileFullPath
   End Function
@@ -376,7 +376,7 @@ Public Class WordReport
 
     Catch ex As Exception
       Dim msg As String = "Debug exception 124355 in GetWordReport ..\\ReportBase\WordReport.vb" & vbNewLine & ex.ToString()
-      LogException.MultipleLog(Provider, "124355_GetWordReport", msg, ExceptionType.Software, True, 1)
+      LogException.MultipleLog(Provider, "124355_GetWordReport", msg, ExceptionType.Exception, True, 1)
     End Try
     Return wordDocument
   End Function
@@ -485,7 +485,7 @@ Public Class WordReport
 
     Catch ex As Exception
       Dim msg As String = "Debug exception 124355 in SetHeader ..\\ReportBase\WordReport.vb" & vbNewLine & ex.ToString()
-      LogException.MultipleLog(Provider, "124355_SetHeader", msg, ExceptionType.Software, True, 1)
+      LogException.MultipleLog(Provider, "124355_SetHeader", msg, ExceptionType.Exception, True, 1)
     End Try
   End Sub
 

@@ -334,5 +334,8 @@ Namespace Model.Setting
         ResolutionHigh = 10370
         ResolutionOriginal = 10371
         ShowOnly = 10372
+        OrganizationSort_alphabetical = 10373
+        OrganizationSort_LastEdited = 10374
+        OrganizationSort_Created = 10375
     End Enum
 End Namespace

@@ -13,6 +13,7 @@ Public Class Group
         Local = 1
         Virtual = 2
         EntraId
+        EVERYBODY = 4
     End Enum
 
 

@@ -44,7 +44,7 @@ Namespace Global.GartaNia.Web
             End If
 
             If TypeOf target Is Fundamentals.Model.Nodes.FileFolder AndAlso
-               CType(target, Fundamentals.Model.Nodes.FileFolder).FolderType <> Fundamentals.Model.FileFolder.FolderTypes.None Then
+               CType(target, Fundamentals.Model.Nodes.FileFolder).FolderType <> Fundamentals.Model.FileFolder.FolderTypes.Undefined Then
                 Return CanMoveFileFolderResult.CannotMoveToImageVideEmailFolder
             End If
 

@@ -165,19 +165,19 @@ Namespace Global.GartaNia.Web
 
         Public Shared Function GetPossibleMergeActions(document As Fundamentals.Model.Document, target As NodeBase, provider As Provider, disablePermissionCache As Boolean) As ActionType()
             '--- No Merge possible
-            If document.IsShortcut OrElse document.SupportMerge = False OrElse document.CheckOutToId <> 0 OrElse document.FileId = target.GetFileId Then Return New ActionType() {ActionType.NotSet}
+            If document.IsShortcut OrElse document.SupportMerge = False OrElse document.CheckOutToId <> 0 OrElse document.FileId = target.GetFileId Then Return New ActionType() {ActionType.NotDefined}
 
             ' Start from every action and remove the ones the target does not allow, so a caller
             ' may get an empty array when no permission is held.
-            Dim values As New List(Of ActionType)(New ActionType() {ActionType.AddSupplement, ActionType.CreateNewVersion, ActionType.NotSet})
-            If Not P.HasPermission(target, PermissionConstants.PermissionNumbers.AddDocumentSupplements, provider, disablePermissionCache) Then values.Remove(ActionType.AddSupplement)
-            If Not P.HasPermission(target, PermissionConstants.PermissionNumbers.EditDocumentProperties, provider, disablePermissionCache) Then values.Remove(ActionType.CreateNewVersion)
+            Dim values As New List(Of ActionType)(New ActionType() {ActionType.NewMinorVersion, ActionType.NewVersion, ActionType.NotDefined})
+            If Not P.HasPermission(target, PermissionConstants.PermissionNumbers.AddDocumentSupplements, provider, disablePermissionCache) Then values.Remove(ActionType.NewMinorVersion)
+            If Not P.HasPermission(target, PermissionConstants.PermissionNumbers.EditDocumentProperties, provider, disablePermissionCache) Then values.Remove(ActionType.NewVersion)
             ' NotSet stays only if the permission matching the latest version kind is held: a
             ' minor version above 0 needs AddDocumentSupplements, and 0 needs
             ' EditDocumentProperties. For example, minor version 1 without AddDocumentSupplements
             ' loses both AddSupplement and NotSet and leaves only CreateNewVersion, or an empty
             ' array if that permission is missing too.
-            If ((document.LatestVersion.MinorVersion > 0) AndAlso (Not P.HasPermission(target, PermissionConstants.PermissionNumbers.AddDocumentSupplements, provider, disablePermissionCache))) OrElse ((document.LatestVersion.MinorVersion = 0) AndAlso (Not P.HasPermission(target, PermissionConstants.PermissionNumbers.EditDocumentProperties, provider, disablePermissionCache))) Then values.Remove(ActionType.NotSet)
+            If ((document.LatestVersion.MinorVersion > 0) AndAlso (Not P.HasPermission(target, PermissionConstants.PermissionNumbers.AddDocumentSupplements, provider, disablePermissionCache))) OrElse ((document.LatestVersion.MinorVersion = 0) AndAlso (Not P.HasPermission(target, PermissionConstants.PermissionNumbers.EditDocumentProperties, provider, disablePermissionCache))) Then values.Remove(ActionType.NotDefined)
             Return values.ToArray
         End Function
 
@@ -375,7 +375,7 @@ Namespace Global.GartaNia.Web
 
             ' A shortcut may only land in a plain folder; any folder with a FolderType other than
             ' None is refused.
-            If TypeOf destination Is Fundamentals.Model.Nodes.FileFolder AndAlso CType(destination, Fundamentals.Model.Nodes.FileFolder).FolderType <> Fundamentals.Model.FileFolder.FolderTypes.None Then Return CanMoveFileResult.No
+            If TypeOf destination Is Fundamentals.Model.Nodes.FileFolder AndAlso CType(destination, Fundamentals.Model.Nodes.FileFolder).FolderType <> Fundamentals.Model.FileFolder.FolderTypes.Undefined Then Return CanMoveFileResult.No
 
             Dim canMoveSourceToDestinationResult As CanMoveFileResult = CanMoveSourceToDestination(source, destination)
             If canMoveSourceToDestinationResult <> CanMoveFileResult.Yes Then Return canMoveSourceToDestinationResult
