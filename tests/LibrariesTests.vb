@@ -60,4 +60,42 @@ Public Class LibrariesTests
         Assert.Equal(10, CInt(account("Credits")))
     End Sub
 
+    <Fact>
+    Public Sub ExecutionStepsCountThroughThePackages()
+        Dim evaluator As New CommonHelperFunctions.ExecutionTimeEvaluator(250, 100)
+        Assert.Equal(1, evaluator.FirstItemOfCurrentStep)
+        Assert.Equal(100, evaluator.LastItemOfCurrentStep)
+        evaluator.StartCalculatePackageExecutionTime()
+        evaluator.FinishCalculatePackageExecutionTime()
+        Assert.Equal(101, evaluator.FirstItemOfCurrentStep)
+        Assert.Equal(200, evaluator.LastItemOfCurrentStep)
+    End Sub
+
+    <Fact>
+    Public Sub CacheKeysNeedNameTableAndId()
+        Assert.True(Gartania.CacheHelperFunctions.ShortLifeObjectCache.ValidateKeyProperties("Document", GartaNia.Fundamentals.Enums.TableId.Document, 5))
+        Assert.False(Gartania.CacheHelperFunctions.ShortLifeObjectCache.ValidateKeyProperties("Document", GartaNia.Fundamentals.Enums.TableId.Document, 0))
+        Assert.False(Gartania.CacheHelperFunctions.ShortLifeObjectCache.ValidateKeyProperties("", GartaNia.Fundamentals.Enums.TableId.Document, 5))
+    End Sub
+
+    <Fact>
+    Public Sub PicturesResizeAndFilesAreRead()
+        Using resized = GartaNia.ImageHelperFunctions.Image.ResizeImage(New Bitmap(200, 100), New Size(50, 50))
+            Assert.Equal(New Size(50, 50), resized.Size)
+        End Using
+        Dim path = TempFile(".txt")
+        File.WriteAllText(path, "abc")
+        Assert.True(Gartania.FileHelperFunctions.File.FileExists(path))
+        Assert.Equal(".txt", Gartania.FileHelperFunctions.File.GetExtension(path))
+        Assert.Equal(3L, Gartania.FileHelperFunctions.File.GetFileSize(path))
+    End Sub
+
+    <Fact>
+    Public Sub OfflineMarksAndDayCountsFollowTheirRules()
+        Assert.True(GartaNia.Functions.Offline.CanMarkOffline(GartaNia.Fundamentals.Enums.OfflineState.Offline))
+        Assert.False(GartaNia.Functions.Offline.CanUnmarkOffline(GartaNia.Fundamentals.Enums.OfflineState.Offline))
+        Assert.Equal(59, GartaNia.Functions.DateTimeHelper.DaysBetween(#2026-01-01#, #2026-03-01#))
+        Assert.Equal(2, GartaNia.Functions.DateTimeHelper.DaysBetween(#2026-01-03 12:00#, #2026-01-02#))
+    End Sub
+
 End Class

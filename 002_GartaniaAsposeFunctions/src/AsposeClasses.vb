@@ -114,7 +114,7 @@ Partial Public Class LicenseManagement
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Shared Function InitilizeNewLicenseModule(ByVal moduleId As Model.License.LicenseType) As Model.License.LicenseModule
-        Dim IsCountModule As Boolean = (Model.License.License.HardcodedInfoDictionary(moduleId).CountModuleType = Model.License.License.TypeCountModule.CountModule)
+        Dim IsCountModule As Boolean = (Model.License.License.HardcodedInfoDictionary(moduleId).CountModuleType = Model.License.License.TypeCountModule.IsCountModule)
         ' Integer.MaxValue and MAX_DATE are the no-limit values. Only the count-module flag is
         ' looked up per module type.
         Dim licenseModule As Model.License.LicenseModule = New Model.License.LicenseModule(CType(moduleId, Integer), Integer.MaxValue, 0, Model.LicenseManager.License.MAX_DATE, IsCountModule)

@@ -409,14 +409,14 @@ Public Class DocumentHelper
         destDocument.Confidential = sourceDocument.Confidential
         Dim clonedMailListParts As New Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.MailList.DocumentMailListPart)
 
-        ' DailyMailParts(False) must not return Nothing, because there is no null check before the
+        ' DailyMailParts must not return Nothing, because there is no null check before the
         ' loop.
-        For Each maillistPart As Fundamentals.Model.MailList.DocumentMailListPart In sourceDocument.DailyMailParts(False)
+        For Each maillistPart As Fundamentals.Model.MailList.DocumentMailListPart In sourceDocument.DailyMailParts
 
             clonedMailListParts.Add(maillistPart.Clone)
         Next
 
-        destDocument.DailyMailParts(clientDateFormat:=False) = clonedMailListParts
+        destDocument.DailyMailParts = clonedMailListParts
         If sourceDocument.Subjects IsNot Nothing Then
             Dim cloneSubjects As New Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.Subject)
             For Each subject As Fundamentals.Model.Subject In sourceDocument.Subjects
@@ -525,7 +525,7 @@ Public Class DocumentHelper
     ''' A documenttypeId should be returned, but we need to know already when importing a file whether
     ''' or not the Type has permissions wor the user. (For Suggested docs, "Bedrijfsprocessen" 
     ''' </summary>
-    Public Shared Function DocumentType_GetDefaultDocumentTypeId(provider As Fundamentals.Model.Provider, Optional documentTypeAccessibility As Fundamentals.Enums.DocumentTypeAccessibility = Fundamentals.Enums.DocumentTypeAccessibility.AllowedInAppOnly) As Integer
+    Public Shared Function DocumentType_GetDefaultDocumentTypeId(provider As Fundamentals.Model.Provider, Optional documentTypeAccessibility As Fundamentals.Enums.DocumentTypeAccessibility = Fundamentals.Enums.DocumentTypeAccessibility.RegularDocuments) As Integer
         ' A positive Filter_Vorm setting is returned directly, and a setting of -2 takes the
         ' user's import preference. Otherwise the allowed list is used, preferring
         ' Niet_voorgesteld and then the first entry. Returns -1 when nothing applies, including an
@@ -543,7 +543,7 @@ Public Class DocumentHelper
             Dim importPreference As Fundamentals.Model.Preferences.ImportPreferences
 
             Try
-                importPreference = CType(Functions.PreferencesCache.GetPreferenceByType(Preferences.UserPreferencesEnum.Import), Fundamentals.Model.Preferences.ImportPreferences)
+                importPreference = CType(Functions.PreferencesCache.GetPreferenceByType(Preferences.UserPreferencesEnum.ImportPreferences), Fundamentals.Model.Preferences.ImportPreferences)
             Catch ex As Exception
                 ' A failure loading the preference returns -1 at once, skipping the list fallback.
                 Return -1
@@ -594,18 +594,18 @@ Public Class DocumentHelper
     ''' A documenttypeId should be returned, but we need to know already when importing a file whether
     ''' or not the Type has permissions wor the user. (For Suggested docs, "Bedrijfsprocessen" 
     ''' </summary>
-    Public Shared Function DocumentType_GetDefaultAllowedDocumentTypeId(provider As Fundamentals.Model.Provider, Optional documentTypeAccessibility As Fundamentals.Enums.DocumentTypeAccessibility = Fundamentals.Enums.DocumentTypeAccessibility.AllowedInAppOnly) As Integer
+    Public Shared Function DocumentType_GetDefaultAllowedDocumentTypeId(provider As Fundamentals.Model.Provider, Optional documentTypeAccessibility As Fundamentals.Enums.DocumentTypeAccessibility = Fundamentals.Enums.DocumentTypeAccessibility.RegularDocuments) As Integer
 
-        ' The default is always looked up with AllowedInAppOnly. documentTypeAccessibility only
+        ' The default is always looked up with RegularDocuments. documentTypeAccessibility only
         ' affects the fallback list below.
-        Dim defaultAllowedDocumentTypeId As Integer = DocumentType_GetDefaultDocumentTypeId(provider, Fundamentals.Enums.DocumentTypeAccessibility.AllowedInAppOnly)
+        Dim defaultAllowedDocumentTypeId As Integer = DocumentType_GetDefaultDocumentTypeId(provider, Fundamentals.Enums.DocumentTypeAccessibility.RegularDocuments)
         If defaultAllowedDocumentTypeId <= 0 Then
 
             Return defaultAllowedDocumentTypeId
         Else
             'Check if the PermissionOrganizationFunction exists for the combination of (DocumentType + DocumentTasks + Aanmaken)
-            If (CInt(CType(Fundamentals.Model.Setting.Value.LoadById(provider, Fundamentals.Model.Setting.SettingEnum.Permissie_Aanmaken), Fundamentals.Model.Setting.DropDownValueNew).Value) <> 10017 OrElse
-                    Fundamentals.Model.Permission.OrganizationalFunction.HasPermission(provider, provider.UserId, Fundamentals.Enums.[Function].Document_Aanmaken_met_andere_type, Fundamentals.Enums.TableId.DocumentTypes, defaultAllowedDocumentTypeId) = True) Then
+            If (CInt(CType(Fundamentals.Model.Setting.Value.LoadById(provider, Fundamentals.Model.Setting.SettingEnum.Permissie_Aanmaken), Fundamentals.Model.Setting.DropDownValueNew).Value(Fundamentals.Model.Setting.TypeSetting.UserSetting)) <> 10017 OrElse
+                    Fundamentals.Model.Permission.OrganizationalFunction.HasPermission(provider, provider.UserId, Fundamentals.Enums.[Function].Document_Create, Fundamentals.Enums.TableId.DocumentTypes, defaultAllowedDocumentTypeId) = True) Then
                 Return defaultAllowedDocumentTypeId
             Else
 
@@ -639,7 +639,7 @@ Public Class DocumentHelper
         ' The setting must parse as Integer.
         Dim defaultEmailDcoumentTypeId As Integer = CType(Model.Settings.AllSettings(Setting.SettingEnum.Filter_Type_e_mail).Value.ValueString, Integer)
 
-        Dim allowedDocumentType As Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.DocumentType) = Fundamentals.Model.DocumentType.LoadAllAllowed(provider, Fundamentals.Enums.DocumentTypeAccessibility.AllowedInAppOnly, True, Nothing)
+        Dim allowedDocumentType As Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.DocumentType) = Fundamentals.Model.DocumentType.LoadAllAllowed(provider, Fundamentals.Enums.DocumentTypeAccessibility.RegularDocuments, True, Nothing)
         ' The configured e-mail type is returned only if it is in the allowed list. Otherwise the
         ' first allowed type is returned, or -1 when none is allowed.
         If allowedDocumentType IsNot Nothing AndAlso allowedDocumentType.Count > 0 AndAlso allowedDocumentType.Any(Function(documentType) (documentType.DocumentTypeId = defaultEmailDcoumentTypeId)) Then
@@ -657,7 +657,7 @@ Public Class DocumentHelper
 
         Dim defaultAttachmentDocumentTypeId As Integer = CType(Model.Settings.AllSettings(Setting.SettingEnum.Filter_Type_Bijlagen).Value.ValueString, Integer)
 
-        Dim allowedDocumentType As Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.DocumentType) = Fundamentals.Model.DocumentType.LoadAllAllowed(provider, Fundamentals.Enums.DocumentTypeAccessibility.AllowedInAppOnly, True, Nothing)
+        Dim allowedDocumentType As Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.DocumentType) = Fundamentals.Model.DocumentType.LoadAllAllowed(provider, Fundamentals.Enums.DocumentTypeAccessibility.RegularDocuments, True, Nothing)
         ' The same rule as for e-mail applies to the attachment type.
         If allowedDocumentType IsNot Nothing AndAlso allowedDocumentType.Count > 0 AndAlso allowedDocumentType.Any(Function(documentType) (documentType.DocumentTypeId = defaultAttachmentDocumentTypeId)) Then
             Return defaultAttachmentDocumentTypeId
@@ -690,7 +690,7 @@ Public Class DocumentHelper
 
         ' When the setting's value is 10017, addresses are listed as "Name (address)"; otherwise
         ' only display names are listed.
-        Dim isVerifiedEmailAddressRequired As Boolean = CInt(CType(Settings.AllSettings(Setting.SettingEnum.Outlook_e_mailadressen_als_link).Value, Fundamentals.Model.Setting.DropDownValueNew).Value) = 10017
+        Dim isVerifiedEmailAddressRequired As Boolean = CInt(CType(Settings.AllSettings(Setting.SettingEnum.Outlook_e_mailadressen_als_link).Value, Fundamentals.Model.Setting.DropDownValueNew).Value(Fundamentals.Model.Setting.TypeSetting.UserSetting)) = 10017
 
         Dim outlookToDisplay As String = MailAddressCollectionToString(email.To, isVerifiedEmailAddressRequired)
         Dim outlookCcDisplay As String = MailAddressCollectionToString(email.Cc, isVerifiedEmailAddressRequired)

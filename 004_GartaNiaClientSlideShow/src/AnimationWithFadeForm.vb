@@ -241,7 +241,7 @@ Public Class AnimationWithFadeForm
             CurrentImage = tempBitmap
             Dim newSize As Size = ImageHelperFunctions.Image.GetSizeFilledInDesiredSize(CurrentImage.Width, CurrentImage.Height, Me.ClientSize.Width, Me.ClientSize.Height, False)
 
-            CurrentImage = Model.Imaging.FitImage(CType(CurrentImage, Bitmap), newSize, Model.Imaging.ImageFitOptions.umIntegral)
+            CurrentImage = Model.Imaging.FitImage(CType(CurrentImage, Bitmap), newSize, Model.Imaging.ImageFitOptions.GrowAndShrink)
 
             Dim x As Integer = (ClientSize.Width - CurrentImage.Width) \ 2
             Dim y As Integer = (ClientSize.Height - CurrentImage.Height) \ 2

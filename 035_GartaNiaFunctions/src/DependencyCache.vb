@@ -33,7 +33,7 @@ Public Class DependencyCache
       ' is returned for a different name.
       Select Case type
         Case NodeType.DocumentExtension : bRet = DocumentExtension.InUse(provider, name)
-        Case NodeType.DocumentFormat : bRet = DocumentFormat.InUse(provider, name)
+        Case NodeType.DocumentFormat : bRet = Fundamentals.Model.DocumentFormat.InUse(provider, name)
         Case NodeType.FileType : bRet = Fundamentals.Model.FileType.InUse(provider, id)
         Case NodeType.FileTypeFolder : bRet = FileTypeFolder.InUse(provider, id)
         Case NodeType.NumberSeries : bRet = NumberSeries.IsUse(provider, id)

@@ -6,7 +6,7 @@ Namespace Model.Permission
   ''' Base of all role-based permissions. Loading, saving and deleting go through
   ''' provider.Permission, and each subtype supplies its PermissionType.
   ''' </summary>
-  Public MustInherit Class Permission
+  Partial Public MustInherit Class Permission
     Inherits GartaNiaObject
     Implements IShowPermissionOnUI
 

@@ -7,7 +7,7 @@ Namespace Model.Setting
     ''' fills from the provider. Written from the subclasses, Settings, Values and the setting
     ''' providers.
     ''' </summary>
-    Public MustInherit Class Value
+    Partial Public MustInherit Class Value
         Inherits GartaNiaObject
 
         Private _Setting As SettingEnum
