@@ -51,6 +51,13 @@ Public Class FundamentalsModelTests
         Assert.Equal("<params/>", CStr(body("request")))
     End Sub
 
+    <Fact>
+    Public Sub EverySettingNumberIsKnownOnce()
+        Assert.True(GartaNia.Fundamentals.Enums.Convert.IsExistsEnumValue(GetType(Model.Setting.SettingEnum), 607))
+        Assert.False(GartaNia.Fundamentals.Enums.Convert.IsExistsEnumValue(GetType(Model.Setting.SettingEnum), -12345))
+        Assert.True(GartaNia.Fundamentals.Enums.Convert.IsExistsEnumValue(GetType(Model.Setting.SettingDropDownItemNew), CLng(Model.Setting.SettingDropDownItemNew.Yes)))
+    End Sub
+
     Public Class Item
         Public Property Id As Integer
         Public Property Name As String

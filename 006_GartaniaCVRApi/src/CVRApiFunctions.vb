@@ -29,7 +29,7 @@ Public Class CVRApiFunctions
 			' access until it yields a non-empty string.
 			If String.IsNullOrEmpty(_CVRApiUrl) Then
 				Try
-					Dim setting As Setting = Settings.AllSettings(SettingEnum.CVR_API_URL)
+					Dim setting As Setting = Settings.AllSettings(SettingEnum.CVR_REST_API_URL)
 					If setting IsNot Nothing Then
 						Dim settingObject As StringValue = DirectCast(setting.Value, StringValue)
 						If settingObject IsNot Nothing Then
@@ -53,7 +53,7 @@ Public Class CVRApiFunctions
 		Get
 			If String.IsNullOrEmpty(_CVRApiUserName) Then
 				Try
-					Dim setting As Setting = Settings.AllSettings(SettingEnum.CVR_API_USER_NAME)
+					Dim setting As Setting = Settings.AllSettings(SettingEnum.CVR_User_Name)
 					If setting IsNot Nothing Then
 						Dim settingObject As StringValue = DirectCast(setting.Value, StringValue)
 						If settingObject IsNot Nothing Then
@@ -73,7 +73,7 @@ Public Class CVRApiFunctions
 		Get
 			If String.IsNullOrEmpty(_CVRApiPassword) Then
 				Try
-					Dim setting As Setting = Settings.AllSettings(SettingEnum.CVR_API_PASSWORD)
+					Dim setting As Setting = Settings.AllSettings(SettingEnum.CVR_Password)
 					If setting IsNot Nothing Then
 						' The password is stored as a PasswordValue, not a StringValue, and
 						' the cast must match that type.

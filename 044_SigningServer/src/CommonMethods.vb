@@ -84,7 +84,7 @@ Public Class CommonMethods
     Public Shared Function GetSigningApiUrlFromSettings() As String
         Dim result As String = String.Empty
         Try
-            Dim setting As GartaNia.Fundamentals.Model.Setting.Setting = GartaNia.Fundamentals.Model.Settings.AllSettings(GartaNia.Fundamentals.Model.Setting.SettingEnum.SigningAPIUrl)
+            Dim setting As GartaNia.Fundamentals.Model.Setting.Setting = GartaNia.Fundamentals.Model.Settings.AllSettings(GartaNia.Fundamentals.Model.Setting.SettingEnum.ElectronicSigning_Signing_API)
             If setting IsNot Nothing AndAlso setting.Value IsNot Nothing Then
                 result = CType(setting.Value, GartaNia.Fundamentals.Model.Setting.StringValue).Value(GartaNia.Fundamentals.Model.Setting.TypeSetting.AdminSetting)
             End If

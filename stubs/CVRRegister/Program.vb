@@ -6,8 +6,8 @@
 '
 '   mono CVRRegister.exe [port] [user] [password] [register.json]
 '
-' Point the CVR_API_URL setting at http://127.0.0.1:<port> and CVR_API_USER_NAME and
-' CVR_API_PASSWORD at the user and password. Stop it with Enter or by ending its process.
+' Point the CVR_REST_API_URL setting at http://127.0.0.1:<port> and CVR_User_Name and
+' CVR_Password at the user and password. Stop it with Enter or by ending its process.
 Imports System.IO
 Imports System.Net
 Imports System.Text

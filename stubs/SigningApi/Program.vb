@@ -7,7 +7,7 @@
 '
 '   mono SigningApi.exe [port] [accessAccount] [accessKey] [settings.json]
 '
-' The signing API base URL (the SigningAPIUrl setting, or the first argument of
+' The signing API base URL (the ElectronicSigning_Signing_API setting, or the first argument of
 ' Account.CreateAccount) is then http://127.0.0.1:<port>/ . Stop it with Enter or by ending its
 ' process.
 Imports System.IO

@@ -1,6 +1,6 @@
 Namespace Enums
 ''' <summary>
-''' FirstElement = 0 and LastElement = 100 bracket the types, which run 1 to 5.
+''' FirstElement = 0 and LastElement = 100 bracket the types, which run 1 to 6.
 ''' </summary>
 Public Enum WorkflowPropertyDataTypes
   FirstElement = 0
@@ -9,6 +9,7 @@ Public Enum WorkflowPropertyDataTypes
   System_Double
   System_DateTime
   System_String
+  Relationship
   LastElement = 100
 End Enum
 End Namespace

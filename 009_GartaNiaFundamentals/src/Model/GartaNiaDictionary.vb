@@ -11,7 +11,7 @@ Namespace Model
     ''' Dictionary that also writes itself to XML in two layouts and reads the second layout back,
     ''' with ordering helpers for Field, Part and User values.
     ''' </summary>
-    Public Class GartaNiaDictionary(Of TKey, TValue)
+    Partial Public Class GartaNiaDictionary(Of TKey, TValue)
         Inherits Dictionary(Of TKey, TValue)
 
         Private _DebugGuidAndTimeCreate As String = String.Empty

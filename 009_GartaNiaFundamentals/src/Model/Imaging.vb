@@ -64,6 +64,7 @@ Namespace Model
 
 		Public Shared Function FitImageSize(imageSize As Size, bounds As Size, options As ImageFitOptions) As Size
 
+			If (options And ImageFitOptions.Stretch) <> 0 Then Return bounds
 			Dim Ratio As Double = Math.Min(bounds.Width / imageSize.Width, bounds.Height / imageSize.Height)
 
 			' Without Shrink a larger image comes back at its own size. Without Grow a smaller one
@@ -156,6 +157,8 @@ Namespace Model
 			Grow = 1
 			Shrink = 2
 			GrowAndShrink = Grow Or Shrink
+			' Fills the bounds exactly, without keeping the proportions (002's ZoomImageNew).
+			Stretch = 4
 		End Enum
 
 #Region "Crop to circle and increase the canvas size"

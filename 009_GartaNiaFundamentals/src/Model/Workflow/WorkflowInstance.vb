@@ -149,7 +149,7 @@ Namespace Model.Workflow
     ''' Holds the instance identifier string in _WorkflowInstance and is written to XML as
     ''' "workflowInstance". LoadByGuid and Abort take this same string.
     ''' </summary>
-    Public Property cpl() As String
+    Public Property WorkflowInstance() As String
       Get
         Return _WorkflowInstance
       End Get
@@ -262,7 +262,7 @@ Namespace Model.Workflow
       SetAttribute(elementName, "workflowName", Me.WorkflowName)
       SetAttribute(elementName, "workflowVersionId", Me.WorkflowVersionId)
       SetAttribute(elementName, "workflowVersion", Me.WorkflowVersion)
-      SetAttribute(elementName, "workflowInstance", Me.cpl)
+      SetAttribute(elementName, "workflowInstance", Me.WorkflowInstance)
       SetAttribute(elementName, "started", Me.Started)
       SetAttribute(elementName, "completed", Me.Completed)
       SetAttribute(elementName, "state", CInt(Me.State))
@@ -301,7 +301,7 @@ Namespace Model.Workflow
                                                   .WorkflowName = GetString(currentElement, "workflowName"),
                                                   .WorkflowVersionId = GetInteger(currentElement, "workflowVersionId"),
                                                   .WorkflowVersion = GetInteger(currentElement, "workflowVersion"),
-                                                  .cpl = GetString(currentElement, "workflowInstance"),
+                                                  .WorkflowInstance = GetString(currentElement, "workflowInstance"),
                                                   .Started = GetDate(currentElement, "started"),
                                                   .Completed = GetDate(currentElement, "completed"),
                                                   .State = CType(GetInteger(currentElement, "state"), WorkflowInstanceState),

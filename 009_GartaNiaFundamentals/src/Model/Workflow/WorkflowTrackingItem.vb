@@ -4,7 +4,7 @@ Namespace Model.Workflow
     ''' WorkflowTrackingItem record. Written from its callers and from the providers that load and save it
     ''' (property names and types as those providers read and write them).
     ''' </summary>
-    Public Class WorkflowTrackingItem
+    Partial Public Class WorkflowTrackingItem
         Inherits GartaNiaObject
 
         Public Sub New()

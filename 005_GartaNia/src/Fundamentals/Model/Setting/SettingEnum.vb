@@ -2664,10 +2664,6 @@ Namespace Fundamentals.Model.Setting
         UserVariable_WorkflowVersion = 2720
         Settings_AdminWebServiceAddress = 2721
         Show_All_File_Statuses = 2722
-        CVR_API_USER_NAME = CVR_User_Name
-        CVR_API_URL = CVR_REST_API_URL
-        CVR_API_PASSWORD = CVR_Password
-        SigningAPIUrl = ElectronicSigning_Signing_API
     End Enum
 
 End Namespace

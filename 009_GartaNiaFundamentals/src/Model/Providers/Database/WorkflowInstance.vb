@@ -71,10 +71,10 @@ Namespace Model.Providers.Database
 				.InitiatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.InitiatedBy, dr.InitiatedBy_Name).DisplayName
 				.WorkflowVersionId = dr.WorkflowVersionId
 				.WorkflowVersion = dr.WorkflowVersion
-				' cpl takes the WorkflowInstance text column. This is the same value LoadByGUID
+				' WorkflowInstance takes the WorkflowInstance text column. This is the same value LoadByGUID
 				' looks up and SaveStartedInformation writes back as @WorkflowInstance, so the
 				' three must stay in step.
-				.cpl = dr.WorkflowInstance
+				.WorkflowInstance = dr.WorkflowInstance
 				.Started = dr.Started
 				.Completed = dr.Completed
 				.State = dr.State
@@ -289,7 +289,7 @@ Namespace Model.Providers.Database
 				.InitiatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.InitiatedBy, dr.InitiatedBy_Name).DisplayName
 				.WorkflowVersionId = dr.WorkflowVersionId
 				.WorkflowVersion = dr.WorkflowVersion
-				.cpl = dr.WorkflowInstance
+				.WorkflowInstance = dr.WorkflowInstance
 				.Started = dr.Started
 				.Completed = dr.Completed
 				.State = dr.State
@@ -499,7 +499,7 @@ Namespace Model.Providers.Database
 				.InitiatedBy_Name = dr.InitiatedBy_Name
 				.WorkflowVersionId = dr.WorkflowVersionId
 				.WorkflowVersion = dr.WorkflowVersion
-				.cpl = dr.WorkflowInstance
+				.WorkflowInstance = dr.WorkflowInstance
 				.Started = dr.Started
 				.Completed = dr.Completed
 				.State = dr.State
@@ -712,7 +712,7 @@ Namespace Model.Providers.Database
 				.InitiatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Me.Provider, dr.InitiatedBy, dr.InitiatedBy_Name).DisplayName
 				.WorkflowVersionId = dr.WorkflowVersionId
 				.WorkflowVersion = dr.WorkflowVersion
-				.cpl = dr.WorkflowInstance
+				.WorkflowInstance = dr.WorkflowInstance
 				.Started = dr.Started
 				.Completed = dr.Completed
 				.State = dr.State
@@ -930,7 +930,7 @@ Namespace Model.Providers.Database
 				.Add("@WorkflowInstanceId", SqlDbType.Int).Value = workflowInstance.WorkflowInstanceId
 				.Add("@WorkflowVersionId", SqlDbType.Int).Value = workflowInstance.WorkflowVersionId
 				.Add("@WorkflowVersion", SqlDbType.Int).Value = workflowInstance.WorkflowVersion
-				.Add("@WorkflowInstance", SqlDbType.NVarChar, 255).Value = workflowInstance.cpl
+				.Add("@WorkflowInstance", SqlDbType.NVarChar, 255).Value = workflowInstance.WorkflowInstance
 				' MIN_DATE is only a starting value. The procedure is expected to overwrite it
 				' through the output direction.
 				With .Add("@ReturnStartedDate", SqlDbType.DateTime)

@@ -1,0 +1,88 @@
+Imports System.Windows.Forms
+
+' UI libraries 023, 033, 038: each control or dialog on a form under Xvfb, driven as its callers do.
+Public Class ControlsTests
+
+    <Fact>
+    Public Sub RtfEditorRoundTripsTextThroughHtml()
+        Using form As New Form(), editor As New RtfHtmlTextEditor.RtfHtmlTextEditorControl With {.Dock = DockStyle.Fill}
+            form.Controls.Add(editor)
+            form.Show() : Application.DoEvents()
+            editor.Rtf = "{\rtf1\ansi Hello {\b bold} world\par second line}"
+            Dim html = editor.Html
+            Assert.Contains("<b>bold</b>", html)
+            editor.SimpleText = ""
+            editor.Html = html
+            Assert.StartsWith("Hello bold world" & vbLf & "second line", editor.SimpleText.Replace(vbCr, ""))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub QueryEditorColoursTagsAndCompletesThem()
+        Using form As New Form(), editor As New HighlightTextEditor.QueryEditor With {.Dock = DockStyle.Fill, .TempFolderPath = IO.Path.Combine(IO.Path.GetTempPath(), "qe")}
+            form.Controls.Add(editor)
+            editor.CustomKeyList.Add("Amount") : editor.CustomKeyList.Add("Customer")
+            editor.RefreshHighlighting()
+            form.Show() : Application.DoEvents()
+            editor.QueryText = "SELECT * FROM Orders WHERE Total > [Workflow.Amount]"
+            Dim text As RichTextBox = editor.Controls.OfType(Of ICSharpCode.TextEditor.TextEditorControl)().First().ActiveTextAreaControl.TextArea
+            text.Select(0, 6)
+            Assert.Equal("Blue", text.SelectionColor.Name)
+            text.Select(text.Text.IndexOf("[Workflow.Amount]"), 17)
+            Assert.Equal("Maroon", text.SelectionColor.Name)
+            editor.QueryText = "SELECT Cu" : editor.SetCursorPosition(9) : editor.DeterminePositions()
+            editor.InsertTextInLastDeterminedPosition("[Workflow.Customer]")
+            Assert.Equal("SELECT [Workflow.Customer]", editor.QueryText)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub NumberFormatDialogKeepsPatternAndCurrencyPlace()
+        Dim suffix = GartaNia.Fundamentals.Model.Designer.Double.TypeShowCurrencyCode.Suffix
+        Using dialog As New GartaNia.PropertyGridEx.NumberEditorDialog(True, "#,###.00", True, "DKK", suffix)
+            Dim timer As New Timer With {.Interval = 300}
+            AddHandler timer.Tick, Sub()
+                                       timer.Stop()
+                                       CType(dialog.Controls.Find("OKButtonX", True)(0), Button).PerformClick()
+                                   End Sub
+            timer.Start()
+            Assert.Equal(DialogResult.OK, dialog.ShowDialog())
+            Assert.Equal("#,###.00", dialog.Pattern)
+            Assert.Equal(suffix, dialog.WhereShowCurrencyCode)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SlideShowPlaysAtTheIntervalItWasGiven()
+        Dim items As New List(Of GartaNia.Client.SlideShow.SlideShowItem)
+        For Each colour In {Drawing.Color.Red, Drawing.Color.Green}
+            Dim file = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".png")
+            Using picture As New Drawing.Bitmap(64, 40)
+                picture.Save(file, Drawing.Imaging.ImageFormat.Png)
+            End Using
+            items.Add(New GartaNia.Client.SlideShow.SlideShowItem(file, colour.Name))
+        Next
+        Using show As New GartaNia.Client.SlideShow.SlideShow With {.List = items, .TimerInterval = 1}
+            Dim play = CType(show.Controls.Find("PlayButtonX", True)(0), Button)
+            Dim timer As New Timer With {.Interval = 500}, ticks = 0, reached = -1
+            AddHandler timer.Tick, Sub()
+                                       ticks += 1
+                                       If ticks = 1 Then play.PerformClick()
+                                       If ticks = 6 Then reached = show.CurrentIndex : play.PerformClick() : timer.Stop() : show.Close()
+                                   End Sub
+            timer.Start()
+            Application.Run(show)
+            Assert.Equal(1, reached)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DebugFormStopsWatching()
+        Using form As New WSDebugger.UserInterface.Forms.DebugForm()
+            form.Show() : Application.DoEvents()
+            form.UpdateWatcherState(False)
+            Assert.False(form.GetWatcherState())
+        End Using
+    End Sub
+
+End Class

@@ -1,0 +1,54 @@
+Imports System.IO
+Imports System.Net
+Imports GartaNia.Fundamentals.Enums
+Imports GartaNia.Fundamentals.Model
+
+' The client's log-in and explorer tree, through 009's own WebService provider, against the
+' application-server stand-in (stubs/GartaNiaServer) started on a free port of 127.0.0.1.
+Public Class ServerTests
+    Implements IDisposable
+
+    Private ReadOnly _server As Process
+    Private ReadOnly _url As String
+
+    Public Sub New()
+        Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
+        probe.Start()
+        Dim port = CType(probe.LocalEndpoint, IPEndPoint).Port
+        probe.Stop()
+        Dim serverDir = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(ServerTests).Assembly.Location), "..", "..", "..", "stubs", "GartaNiaServer"))
+        Dim data = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xml")
+        IO.File.Copy(Path.Combine(serverDir, "data.xml"), data)
+        _server = Process.Start(New ProcessStartInfo("mono", $"""{Path.Combine(serverDir, "bin", "Debug", "GartaNiaServer.exe")}"" {port} ""{data}""") With {
+            .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True})
+        _url = "http://127.0.0.1:" & port
+        For i = 1 To 100
+            Try
+                Using client As New Sockets.TcpClient("127.0.0.1", port)
+                End Using
+                Exit For
+            Catch ex As Sockets.SocketException
+                Threading.Thread.Sleep(100)
+            End Try
+        Next
+        Global.GartaNia.ApplicationContext.CreateWebServerApplicationContext(_url, _url)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Not _server.HasExited Then _server.Kill()
+    End Sub
+
+    <Fact>
+    Public Sub LogInChecksThePasswordAndTheTreeLoads()
+        Dim anonymous = Providers.WebService.Provider.Create(Session.WebServiceSession.Create())
+        Assert.Null(Users.User.LoadByPassword(anonymous, "demo", "wrong", ""))
+        Dim user = Users.User.LoadByPassword(anonymous, "demo", "demo", "")
+        Assert.Equal(1, user.UserId)
+        Dim roots = Nodes.NodeBase.LoadTreeLevel(anonymous, 0, NodeType.Non_Specified, NodeType.Non_Specified)
+        Assert.Equal("Example Ltd", Assert.Single(roots).Name)
+        Dim documents = Nodes.NodeBase.LoadTreeLevel(anonymous, 100, NodeType.File, NodeType.File, showDocuments:=True)
+        Assert.Equal(2, documents.Count)
+        Assert.Equal(2, DocumentVersion.LoadLatest(anonymous, 1000).MajorVersion)
+    End Sub
+
+End Class
