@@ -32,19 +32,19 @@ namespace GartaNia.Workflow.ActivitiesV2
         {
             base.BeforeInternalExecute(context);
             //Apply Publisher
-            if (ActivityData.DocumentPublisher.PublisherType == PublisherType.LocalUserPublish)
+            if (ActivityData.DocumentPublisher.PublisherType == PublisherType.WorkflowStarter)
             {
                 // The type is changed first, so the second check below cannot match a value
                 // rewritten here.
-                ActivityData.DocumentPublisher.PublisherType = PublisherType.UserPublish;
+                ActivityData.DocumentPublisher.PublisherType = PublisherType.User;
                 ActivityData.DocumentPublisher.PublisherIdentifier = UserId.ToString();
             }
 
-            // Group signing is mapped to GroupSigning, but the identifier is still set to the
+            // The starter's library groups are mapped to LocalGartaNiaLibraryGroups; the identifier is the
             // starting user's id, not a group id.
-            if (ActivityData.DocumentPublisher.PublisherType == PublisherType.LocalGroupSigning)
+            if (ActivityData.DocumentPublisher.PublisherType == PublisherType.WorkFlowStarterLibraryGroups)
             {
-                ActivityData.DocumentPublisher.PublisherType = PublisherType.GroupSigning;
+                ActivityData.DocumentPublisher.PublisherType = PublisherType.LocalGartaNiaLibraryGroups;
                 ActivityData.DocumentPublisher.PublisherIdentifier = UserId.ToString();
             }
         }

@@ -227,7 +227,7 @@ namespace GartaNia.Workflow.WPFDesigner
                 wrappers.Add(new ToolboxItemWrapper(typeof(MoveFileActivity), GetImagePath("Move_16x16"), Label.GetLabel("@Workflow_MoveFileActivity")));
             }
 
-            if (Workflow.TableId == TableId.Metaform)
+            if (Workflow.TableId == TableId.Form)
             {
                 wrappers.Add(new ToolboxItemWrapper(typeof(MoveFormActivity), GetImagePath("Move_16x16"), Label.GetLabel("@Workflow_MoveFormActivity")));
             }

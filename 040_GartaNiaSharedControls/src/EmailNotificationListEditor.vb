@@ -246,9 +246,9 @@ Public Class EmailNotificationListEditor
     End Sub
 
     Public Sub SetHotKeys() Implements IHotKeysDefinable.SetHotKeys
-        HotKeysManager.SetShortCut(AddButtonItem, HotKeys.HotKey.HotKeyAction.Add)
-        HotKeysManager.SetShortCut(EditButtonItem, HotKeys.HotKey.HotKeyAction.Edit)
-        HotKeysManager.SetShortCut(RemoveButtonItem, HotKeys.HotKey.HotKeyAction.Remove)
+        HotKeysManager.SetShortCut(AddButtonItem, HotKeys.HotKey.HotKeyAction.AddNewItem)
+        HotKeysManager.SetShortCut(EditButtonItem, HotKeys.HotKey.HotKeyAction.EditSelectedItem)
+        HotKeysManager.SetShortCut(RemoveButtonItem, HotKeys.HotKey.HotKeyAction.Delete)
     End Sub
 #End Region
 

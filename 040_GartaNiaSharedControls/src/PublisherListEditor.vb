@@ -237,9 +237,9 @@ Public Class PublisherListEditor
     End Sub
 
     Public Sub SetHotKeys() Implements IHotKeysDefinable.SetHotKeys
-        HotKeysManager.SetShortCut(AddButtonItem, HotKey.HotKeyAction.Attachments_Add)
-        HotKeysManager.SetShortCut(EditButtonItem, HotKey.HotKeyAction.Attachments_Edit)
-        HotKeysManager.SetShortCut(RemoveButtonItem, HotKey.HotKeyAction.Attachments_Delete)
+        HotKeysManager.SetShortCut(AddButtonItem, HotKey.HotKeyAction.AddNewItem)
+        HotKeysManager.SetShortCut(EditButtonItem, HotKey.HotKeyAction.EditSelectedItem)
+        HotKeysManager.SetShortCut(RemoveButtonItem, HotKey.HotKeyAction.Delete)
     End Sub
 #End Region
 

@@ -87,7 +87,7 @@ Public Class PublisherSelectorForm : Inherits FormWithValidation
 
         Me.ValidateAll(True)
         If (Me.IsValidated) Then
-            Dim cultureString As String = Fundamentals.Enums.Convert.LanguageToCultureName(TryCast(Me.LanguageSelector.SelectedItem, ItemLanguage).Language.Language)
+            Dim cultureString As String = Fundamentals.Enums.Convert.LanguageToCultureName(TryCast(Me.LanguageSelector.SelectedItem, ItemLanguage).Language.cpb)
 
             ' The field is not Nothing here, because Load has already read
             ' DocumentPublisherInformation, which creates a default.
@@ -182,7 +182,7 @@ Xml.Serialization.XmlIgnore()>
     End Function
 
     Private Sub SetEmailDefaultLanguage(ByVal selector As PublisherSelector)
-        Dim systemDefaultLanguageId As Integer = CInt(Setting.Value.LoadById(GartaNia.Client.Common.MyApplication.Provider, Setting.SettingEnum.DefaultLanguage).ValueString(Setting.TypeSetting.System, False))
+        Dim systemDefaultLanguageId As Integer = CInt(Setting.Value.LoadById(GartaNia.Client.Common.MyApplication.Provider, Setting.SettingEnum.DefaultLanguage).ValueString(Setting.TypeSetting.AdminSetting, False))
         Dim UserId As Integer
         Dim defaultLanguageId As Integer = systemDefaultLanguageId
 
@@ -230,7 +230,7 @@ Xml.Serialization.XmlIgnore()>
         ' The counter is 1-based, so every index is offset by 1. The first match wins, and with no
         ' match the current selection stays.
         For AddCounter As Integer = 1 To Me.LanguageSelector.Items.Count
-            If TryCast(Me.LanguageSelector.Items(AddCounter - 1), ItemLanguage).Language.Language = LanguageID Then
+            If TryCast(Me.LanguageSelector.Items(AddCounter - 1), ItemLanguage).Language.cpb = LanguageID Then
                 Me.LanguageSelector.SelectedIndex = AddCounter - 1
                 Exit For
             End If
@@ -245,7 +245,7 @@ Xml.Serialization.XmlIgnore()>
         ' The current user's language goes first, so index 0 becomes the initial choice. The other
         ' languages keep the order LoadAll returns.
         For Each Lang As Language In allLanguages
-            If Lang.Language = userLanguage Then
+            If Lang.cpb = userLanguage Then
                 languages.Add(Lang)
                 Exit For
             End If
@@ -254,7 +254,7 @@ Xml.Serialization.XmlIgnore()>
         For Each Lang As Language In allLanguages
             ' Every entry equal to the user's language is skipped here, so that language appears
             ' only once.
-            If Lang.Language <> userLanguage Then
+            If Lang.cpb <> userLanguage Then
                 languages.Add(Lang)
             End If
         Next

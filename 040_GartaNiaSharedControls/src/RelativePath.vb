@@ -207,10 +207,10 @@ Public Class RelativePath
 	Private Sub PathDataGridViewX_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) _
 			Handles PathDataGridViewX.GotFocus
 		' Adding hot keys
-		Client.UserInterface.Forms.HotKeysManager.SetShortCut(Me.AddButtonItem, Fundamentals.Model.HotKeys.HotKey.HotKeyAction.ADD_OBJECT)
+		Client.UserInterface.Forms.HotKeysManager.SetShortCut(Me.AddButtonItem, Fundamentals.Model.HotKeys.HotKey.HotKeyAction.AddNewItem)
 		' These shortcuts are active only while the grid has focus. LostFocus clears them again.
-		Client.UserInterface.Forms.HotKeysManager.SetShortCut(Me.EditButtonItem, Fundamentals.Model.HotKeys.HotKey.HotKeyAction.EDIT_OBJECT)
-		Client.UserInterface.Forms.HotKeysManager.SetShortCut(Me.DeleteButtonItem, Fundamentals.Model.HotKeys.HotKey.HotKeyAction.REMOVE_OBJECT)
+		Client.UserInterface.Forms.HotKeysManager.SetShortCut(Me.EditButtonItem, Fundamentals.Model.HotKeys.HotKey.HotKeyAction.EditSelectedItem)
+		Client.UserInterface.Forms.HotKeysManager.SetShortCut(Me.DeleteButtonItem, Fundamentals.Model.HotKeys.HotKey.HotKeyAction.Delete)
 	End Sub
 
 	Private Sub PathDataGridViewX_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) _

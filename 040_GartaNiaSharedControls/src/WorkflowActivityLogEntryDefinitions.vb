@@ -142,9 +142,9 @@ Public Class WorkflowActivityLogEntryDefinitions
     End Sub
 
     Public Sub SetHotKeys() Implements IHotKeysDefinable.SetHotKeys
-        HotKeysManager.SetShortCut(Me.AddButtonItem, HotKey.HotKeyAction.WorkflowActivityLogEntryDefinitionAdd)
-        HotKeysManager.SetShortCut(Me.EditButtonItem, HotKey.HotKeyAction.WorkflowActivityLogEntryDefinitionEdit)
-        HotKeysManager.SetShortCut(Me.DeleteButtonItem, HotKey.HotKeyAction.WorkflowActivityLogEntryDefinitionDelete)
+        HotKeysManager.SetShortCut(Me.AddButtonItem, HotKey.HotKeyAction.AddNewItem)
+        HotKeysManager.SetShortCut(Me.EditButtonItem, HotKey.HotKeyAction.EditSelectedItem)
+        HotKeysManager.SetShortCut(Me.DeleteButtonItem, HotKey.HotKeyAction.Delete)
     End Sub
 #End Region
 End Class

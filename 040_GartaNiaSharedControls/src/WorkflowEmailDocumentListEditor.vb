@@ -195,9 +195,9 @@ Public Class WorkflowEmailDocumentListEditor
     End Sub
 
     Public Sub SetHotKeys() Implements Client.UserInterface.Forms.IHotKeysDefinable.SetHotKeys
-        Client.UserInterface.Forms.HotKeysManager.SetShortCut(AddButtonItem, Fundamentals.Model.HotKeys.HotKey.HotKeyAction.InsertItem)
-        Client.UserInterface.Forms.HotKeysManager.SetShortCut(EditButtonItem, Fundamentals.Model.HotKeys.HotKey.HotKeyAction.EditItem)
-        Client.UserInterface.Forms.HotKeysManager.SetShortCut(RemoveButtonItem, Fundamentals.Model.HotKeys.HotKey.HotKeyAction.DeleteItem)
+        Client.UserInterface.Forms.HotKeysManager.SetShortCut(AddButtonItem, Fundamentals.Model.HotKeys.HotKey.HotKeyAction.AddNewItem)
+        Client.UserInterface.Forms.HotKeysManager.SetShortCut(EditButtonItem, Fundamentals.Model.HotKeys.HotKey.HotKeyAction.EditSelectedItem)
+        Client.UserInterface.Forms.HotKeysManager.SetShortCut(RemoveButtonItem, Fundamentals.Model.HotKeys.HotKey.HotKeyAction.Delete)
     End Sub
 
 End Class

@@ -66,8 +66,8 @@ Public Class WorkflowItemLocationSelector
             Me.WorkflowBaseLocationRadioButton.Visible = False
             Me.WorkflowBaseRadioButton.Visible = False
         Else
-            Me.WorkflowBaseLocationRadioButton.Visible = ActivitiesV1.WorkflowItemLocation.IsLocationTypeAvailable(ActivitiesV1.WorkflowItemLocationType.SAME_AS_WORKFLOW_BASE_DOC, WorkflowBaseTableId, ObjectToLocate)
-            Me.WorkflowBaseRadioButton.Visible = ActivitiesV1.WorkflowItemLocation.IsLocationTypeAvailable(ActivitiesV1.WorkflowItemLocationType.CURRENT_DOCUMENT, WorkflowBaseTableId, ObjectToLocate)
+            Me.WorkflowBaseLocationRadioButton.Visible = ActivitiesV1.WorkflowItemLocation.IsLocationTypeAvailable(ActivitiesV1.WorkflowItemLocationType.WorkflowBaseLocation, WorkflowBaseTableId, ObjectToLocate)
+            Me.WorkflowBaseRadioButton.Visible = ActivitiesV1.WorkflowItemLocation.IsLocationTypeAvailable(ActivitiesV1.WorkflowItemLocationType.WorkflowBase, WorkflowBaseTableId, ObjectToLocate)
             ' This adds back the 15 pixels the constructor removes. For example, the designer
             ' height of 99 becomes 84 and then returns to 99.
             If Me.WorkflowBaseRadioButton.Visible Then
@@ -107,8 +107,8 @@ Public Class WorkflowItemLocationSelector
         ' OU folders always report HARDCODED whatever the button states are, because their
         ' buttons are hidden.
         If ObjectToLocate = TableId.OU_FOLDER Then Return ActivitiesV1.WorkflowItemLocationType.HARDCODED 'Not comfortable: this is because OU folders are hardcoded but it is not a location type but a special rule...
-        If Me.WorkflowBaseLocationRadioButton.Checked Then Return ActivitiesV1.WorkflowItemLocationType.SAME_AS_WORKFLOW_BASE_DOC
-        If Me.WorkflowBaseRadioButton.Checked Then Return ActivitiesV1.WorkflowItemLocationType.CURRENT_DOCUMENT
+        If Me.WorkflowBaseLocationRadioButton.Checked Then Return ActivitiesV1.WorkflowItemLocationType.WorkflowBaseLocation
+        If Me.WorkflowBaseRadioButton.Checked Then Return ActivitiesV1.WorkflowItemLocationType.WorkflowBase
         If Me.HardcodedRadioButton.Checked Then Return ActivitiesV1.WorkflowItemLocationType.HARDCODED
         ' When no button is checked, this returns the enum's zero value.
         Return Nothing
@@ -118,8 +118,8 @@ Public Class WorkflowItemLocationSelector
         ' All three are assigned explicitly, so a type matching none of them leaves every
         ' button unchecked.
         Me.HardcodedRadioButton.Checked = (locationType = ActivitiesV1.WorkflowItemLocationType.HARDCODED)
-        Me.WorkflowBaseLocationRadioButton.Checked = (locationType = ActivitiesV1.WorkflowItemLocationType.SAME_AS_WORKFLOW_BASE_DOC)
-        Me.WorkflowBaseRadioButton.Checked = (locationType = ActivitiesV1.WorkflowItemLocationType.CURRENT_DOCUMENT)
+        Me.WorkflowBaseLocationRadioButton.Checked = (locationType = ActivitiesV1.WorkflowItemLocationType.WorkflowBaseLocation)
+        Me.WorkflowBaseRadioButton.Checked = (locationType = ActivitiesV1.WorkflowItemLocationType.WorkflowBase)
         Me.OnValueChanged(Me, EventArgs.Empty)
     End Sub
 

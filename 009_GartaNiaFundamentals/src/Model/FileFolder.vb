@@ -31,6 +31,8 @@ Namespace Model
             Undefined = -1
             Activities = 6
             Appointments = 7
+            ' A folder of a case file; the move dialogs do not offer it as a target.
+            File = 8
         End Enum
 
         Public Shared UploadedDocumentsSystemFolderName As String = "Uploaded documents"

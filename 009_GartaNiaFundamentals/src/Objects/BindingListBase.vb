@@ -6,7 +6,7 @@ Namespace Objects
   ''' new item through the item's FromXml). Only ObjectBase items take part in the XML. Written
   ''' from the list classes that derive from it.
   ''' </summary>
-  Public MustInherit Class BindingListBase(Of T)
+  Partial Public MustInherit Class BindingListBase(Of T)
     Inherits System.ComponentModel.BindingList(Of T)
 
     Public Sub New()

@@ -232,5 +232,81 @@ Namespace Global.GartaNia.Client.UserInterface.BaseClasses
 
 #End Region
 
+#Region "Condition generator menus"
+
+        ''' <summary>The object types a condition row can test: the edited object itself and the workflow properties.</summary>
+        Public Sub RenderObjectTypeMenu(contextMenuStrip As System.Windows.Forms.ContextMenuStrip, tableId As Fundamentals.Enums.TableId)
+            contextMenuStrip.Items.Clear()
+            Dim provider = Global.GartaNia.SharedControls.My.Application.Provider
+            For Each objectType As Fundamentals.Enums.TableId In {tableId, Fundamentals.Enums.TableId.Workflow}.Distinct()
+                AddComboItemMenu(contextMenuStrip, New Global.GartaNia.SharedControls.ComboItem(CInt(objectType), Fundamentals.EnumValueToLabel.EnumValueToString(provider, objectType)))
+            Next
+        End Sub
+
+        Public Sub RenderAndOrMenu(contextMenuStrip As System.Windows.Forms.ContextMenuStrip)
+            contextMenuStrip.Items.Clear()
+            Dim provider = Global.GartaNia.SharedControls.My.Application.Provider
+            For Each rowOperator As Fundamentals.Enums.RowOperators In {Fundamentals.Enums.RowOperators.AND, Fundamentals.Enums.RowOperators.OR}
+                AddComboItemMenu(contextMenuStrip, New Global.GartaNia.SharedControls.ComboItem(CInt(rowOperator), Fundamentals.EnumValueToLabel.EnumValueToString(provider, rowOperator)))
+            Next
+        End Sub
+
+        ''' <summary>The operators the field of the row allows (see GetAllowedOperators).</summary>
+        Public Sub RenderConditionOperatorMenu(contextMenuStrip As System.Windows.Forms.ContextMenuStrip, fieldComboItem As Global.GartaNia.SharedControls.ComboItem, allOperators As Boolean)
+            contextMenuStrip.Items.Clear()
+            Dim provider = Global.GartaNia.SharedControls.My.Application.Provider
+            For Each operation As Fundamentals.Enums.Operations In GetAllowedOperators(fieldComboItem, allOperators)
+                AddComboItemMenu(contextMenuStrip, New Global.GartaNia.SharedControls.ComboItem(CInt(operation), Fundamentals.EnumValueToLabel.EnumValueToString(provider, operation)))
+            Next
+        End Sub
+
+        ''' <summary>
+        ''' The values a built-in field can be compared with: true and false for a boolean field;
+        ''' other built-in fields offer no fixed values, so the menu stays empty.
+        ''' </summary>
+        Public Sub RenderBuiltInFieldValuesMenu(contextMenuStrip As System.Windows.Forms.ContextMenuStrip, builtInField As Fundamentals.Model.MicrosoftOfficeProperty.GartaniaBuiltInField)
+            contextMenuStrip.Items.Clear()
+            Dim provider = Global.GartaNia.SharedControls.My.Application.Provider
+            Select Case Converting.ConvertToBaseFieldType(builtInField)
+                Case Fundamentals.Enums.Designer.BaseFieldType.Bool, Fundamentals.Enums.Designer.BaseFieldType.YesNo, Fundamentals.Enums.Designer.BaseFieldType.Boolean
+                    For Each value As Boolean In {True, False}
+                        AddComboItemMenu(contextMenuStrip, New Global.GartaNia.SharedControls.ComboItem(If(value, 1, 0), Fundamentals.EnumValueToLabel.EnumValueToString(provider, value), CStr(value), -1, Fundamentals.Enums.Designer.BaseFieldType.Bool))
+                    Next
+            End Select
+        End Sub
+
+        ''' <summary>
+        ''' The operators a field of the given type can be tested with; the first is the default
+        ''' when the field changes. allOperators gives every text and number operator whatever the type.
+        ''' </summary>
+        Public Shared Function GetAllowedOperators(fieldComboItem As Global.GartaNia.SharedControls.ComboItem, allOperators As Boolean) As List(Of Fundamentals.Enums.Operations)
+            Dim textOperators As Fundamentals.Enums.Operations() = {Fundamentals.Enums.Operations.Equal, Fundamentals.Enums.Operations.NotEqual,
+                Fundamentals.Enums.Operations.Contains, Fundamentals.Enums.Operations.NotContains, Fundamentals.Enums.Operations.StartsWith,
+                Fundamentals.Enums.Operations.NotStartsWith, Fundamentals.Enums.Operations.EndsWith, Fundamentals.Enums.Operations.NotEndsWith,
+                Fundamentals.Enums.Operations.IsEmpty}
+            Dim numberOperators As Fundamentals.Enums.Operations() = {Fundamentals.Enums.Operations.Equal, Fundamentals.Enums.Operations.NotEqual,
+                Fundamentals.Enums.Operations.Less, Fundamentals.Enums.Operations.LessEqual, Fundamentals.Enums.Operations.Great,
+                Fundamentals.Enums.Operations.GreatEqual, Fundamentals.Enums.Operations.IsEmpty}
+            If allOperators Then Return textOperators.Union(numberOperators).ToList()
+            Select Case SingleConditionRow.GetSystemTypeOfField(fieldComboItem)
+                Case Fundamentals.Enums.Designer.BaseFieldType.Integer, Fundamentals.Enums.Designer.BaseFieldType.Double,
+                     Fundamentals.Enums.Designer.BaseFieldType.Numeric, Fundamentals.Enums.Designer.BaseFieldType.Date
+                    Return numberOperators.ToList()
+                Case Fundamentals.Enums.Designer.BaseFieldType.Bool, Fundamentals.Enums.Designer.BaseFieldType.YesNo,
+                     Fundamentals.Enums.Designer.BaseFieldType.Boolean, Fundamentals.Enums.Designer.BaseFieldType.CheckBox
+                    Return New List(Of Fundamentals.Enums.Operations) From {Fundamentals.Enums.Operations.Equal, Fundamentals.Enums.Operations.NotEqual}
+                Case Fundamentals.Enums.Designer.BaseFieldType.User, Fundamentals.Enums.Designer.BaseFieldType.UserGroup,
+                     Fundamentals.Enums.Designer.BaseFieldType.UserPicker, Fundamentals.Enums.Designer.BaseFieldType.GroupPicker
+                    Return New List(Of Fundamentals.Enums.Operations) From {Fundamentals.Enums.Operations.PickerEqual,
+                        Fundamentals.Enums.Operations.PickerContainAll, Fundamentals.Enums.Operations.PickerNOTContainAny, Fundamentals.Enums.Operations.IsEmpty}
+                Case Fundamentals.Enums.Designer.BaseFieldType.MultiEntry, Fundamentals.Enums.Designer.BaseFieldType.MultiEntryWithValuesForSelect
+                    Return New List(Of Fundamentals.Enums.Operations) From {Fundamentals.Enums.Operations.In, Fundamentals.Enums.Operations.NotIn, Fundamentals.Enums.Operations.IsEmpty}
+                Case Else
+                    Return textOperators.ToList()
+            End Select
+        End Function
+
+#End Region
+
     End Class
 End Namespace

@@ -405,7 +405,7 @@ Public Class WorkflowEditField
         ' is hidden.
         If Me.Workflow.WorkflowId = 0 Then Me.NewWorkflowCheckBoxX.Checked = True
 
-        If CType(Settings.AllSettings([Setting].SettingEnum.UserVariable_WorkflowVersion).Value, [Setting].DropDownValueNew).Value = [Setting].DropDownValueNewEnum.UserVariable_WorkflowVersion_New Then
+        If CType(Settings.AllSettings([Setting].SettingEnum.UserVariable_WorkflowVersion).Value, [Setting].DropDownValueNew).Value([Setting].TypeSetting.UserSetting) = [Setting].SettingDropDownItemNew.UserVariable_WorkflowVersion_New Then
             ' The 2.0 choice is only shown for unsaved workflows, and only when the user setting
             ' selects the new workflow version.
             Me.NewWorkflowLabelX.Visible = Me.Workflow.WorkflowId = 0

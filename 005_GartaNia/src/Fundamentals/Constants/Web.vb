@@ -2,7 +2,7 @@ Namespace Fundamentals.Constants
     ''' <summary>
     ''' Checks on web values shared by the model and the helper classes.
     ''' </summary>
-    Public NotInheritable Class Web
+    Partial Public NotInheritable Class Web
 
         Private Sub New()
         End Sub

@@ -2133,6 +2133,8 @@ Namespace Fundamentals.Enums.Workflow
     ModelWorkflowField = 70
     ModelWorkflowEmailAddress = 71
     InitiatorSupervisor = 72
+    currentDocumentOwner = 73
+    Role = 74
   End Enum
 End Namespace
 

@@ -337,5 +337,7 @@ Namespace Model.Setting
         OrganizationSort_alphabetical = 10373
         OrganizationSort_LastEdited = 10374
         OrganizationSort_Created = 10375
+        ' The workflow version a user works with (setting UserVariable_WorkflowVersion); New is 2.0.
+        UserVariable_WorkflowVersion_New = 10376
     End Enum
 End Namespace

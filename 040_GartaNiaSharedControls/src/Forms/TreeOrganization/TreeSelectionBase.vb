@@ -234,7 +234,7 @@ Namespace Forms.TreeOrganization
 #Region " Images "
 
         Friend Function GetTreeNodeImageIndex(ByVal newNodeData As NodeBase) As Integer
-            If TypeOf newNodeData Is Fundamentals.Model.Nodes.Document AndAlso CType(newNodeData, Fundamentals.Model.Nodes.Document).IsLinkedDocument AndAlso CType(newNodeData, Fundamentals.Model.Nodes.Document).LinkType = LinkType.External Then
+            If TypeOf newNodeData Is Fundamentals.Model.Nodes.Document AndAlso CType(newNodeData, Fundamentals.Model.Nodes.Document).IsLinkedDocument AndAlso CType(newNodeData, Fundamentals.Model.Nodes.Document).LinkType = LinkType.URL Then
                 Throw New Exception("Support of external images is not implemented yet")
             Else
                 ' Each image and resolution pair is loaded once and then reused for every node

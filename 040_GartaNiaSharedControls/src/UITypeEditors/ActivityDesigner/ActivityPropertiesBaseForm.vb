@@ -206,7 +206,7 @@ Public Class ActivityPropertiesBaseForm
 
     Public Shared Function GartaNiaDateToString(ByVal gartaNiaDate As GartaNiaDate) As String
 
-        If gartaNiaDate.DateType = GartaNiaDate.PredeterminedDateEnum.DateTimeEnumerator Then
+        If gartaNiaDate.DateType = Fundamentals.Enums.PredeterminedDate.ExactDate Then
             ' FromOADate gives an unspecified Kind, which ToLocalTime treats as UTC.
             Return Date.FromOADate(CDbl(gartaNiaDate.Value)).ToLocalTime.ToShortDateString
         Else

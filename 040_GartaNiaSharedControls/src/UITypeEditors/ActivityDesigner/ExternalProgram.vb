@@ -293,9 +293,9 @@ Public Class ExternalProgram
     End Sub
 
     Public Sub SetHotKeys() Implements IHotKeysDefinable.SetHotKeys
-        HotKeysManager.SetShortCut(AddButtonItem, HotKey.HotKeyAction.AddNew)
-        HotKeysManager.SetShortCut(EditButtonItem, HotKey.HotKeyAction.EditCurrent)
-        HotKeysManager.SetShortCut(DeleteButtonItem, HotKey.HotKeyAction.DeleteCurrent)
+        HotKeysManager.SetShortCut(AddButtonItem, HotKey.HotKeyAction.AddNewItem)
+        HotKeysManager.SetShortCut(EditButtonItem, HotKey.HotKeyAction.EditSelectedItem)
+        HotKeysManager.SetShortCut(DeleteButtonItem, HotKey.HotKeyAction.Delete)
     End Sub
 
 #End Region

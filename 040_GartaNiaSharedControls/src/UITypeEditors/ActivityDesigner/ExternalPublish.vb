@@ -36,13 +36,13 @@ Public Class ExternalPublish
 
         ' The title is only set for these four type and action pairs; any other pair keeps the
         ' title the base form gave it.
-        If Data.ExternalPublishSiteType = Fundamentals.Model.ExternalPublish.ExternalPublishSiteType.GartaNia AndAlso Data.ActionType = ExternalPublishActivityData.ExternalPublishActionType.PublishDocument Then
+        If Data.ExternalPublishSiteType = Fundamentals.Model.ExternalPublish.ExternalPublishSiteType.GartaNia AndAlso Data.ActionType = ExternalPublishActivityData.ExternalPublishActionType.Publish Then
             Me.Text = Fundamentals.Label.GetLabel("@Workflow_ExternalPublishToTelleraActivity")
-        ElseIf Data.ExternalPublishSiteType = Fundamentals.Model.ExternalPublish.ExternalPublishSiteType.SharePoint AndAlso Data.ActionType = ExternalPublishActivityData.ExternalPublishActionType.PublishDocument Then
+        ElseIf Data.ExternalPublishSiteType = Fundamentals.Model.ExternalPublish.ExternalPublishSiteType.SharePoint AndAlso Data.ActionType = ExternalPublishActivityData.ExternalPublishActionType.Publish Then
             Me.Text = Fundamentals.Label.GetLabel("@Workflow_ExternalPublishToSharePointActivity")
-        ElseIf Data.ExternalPublishSiteType = Fundamentals.Model.ExternalPublish.ExternalPublishSiteType.GartaNia AndAlso Data.ActionType = ExternalPublishActivityData.ExternalPublishActionType.RemoveDocument Then
+        ElseIf Data.ExternalPublishSiteType = Fundamentals.Model.ExternalPublish.ExternalPublishSiteType.GartaNia AndAlso Data.ActionType = ExternalPublishActivityData.ExternalPublishActionType.Unpublish Then
             Me.Text = Fundamentals.Label.GetLabel("@Workflow_ExternalUnpublishFromTelleraActivity")
-        ElseIf Data.ExternalPublishSiteType = Fundamentals.Model.ExternalPublish.ExternalPublishSiteType.SharePoint AndAlso Data.ActionType = ExternalPublishActivityData.ExternalPublishActionType.RemoveDocument Then
+        ElseIf Data.ExternalPublishSiteType = Fundamentals.Model.ExternalPublish.ExternalPublishSiteType.SharePoint AndAlso Data.ActionType = ExternalPublishActivityData.ExternalPublishActionType.Unpublish Then
             Me.Text = Fundamentals.Label.GetLabel("@Workflow_ExternalUnpublishFromSharePointActivity")
         End If
 

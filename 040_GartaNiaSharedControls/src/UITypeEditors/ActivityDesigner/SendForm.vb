@@ -222,7 +222,7 @@ Public Class SendForm
         EmailNotificationListEditor.WorkflowVersionProperties = Me.WorkflowVersion.WorkflowVersionProperties
         SubjectTextBoxX.Initialize(TableId, WorkflowVersion.WorkflowVersionProperties)
         ' Only forms of type Create are offered, sorted by translated label.
-        Dim forms As GartaNiaObjectList(Of Form) = Form.LoadByType(My.Application.Provider, FormType.Create, Form.SortType.TranslatedLabel)
+        Dim forms As GartaNiaObjectList(Of Form) = Form.LoadByType(My.Application.Provider, FormType.Create, Form.SortType.ByName)
         ' Set the member names before DataSource so the list binds to the id and label columns.
         ' This overrides the designer's "Text".
         FormComboBoxEx.ValueMember = "FormId"

@@ -282,7 +282,7 @@ Public Class TreeSelectionActivityBaseForm
     Friend Function GetTreeNodeImageIndex(ByVal newNodeData As Model.Nodes.NodeBase) As Integer
         ' Linked documents of link type Link throw. Any other item gets a shared image, cached in
         ' the ImageList once per image and resolution key.
-        If TypeOf newNodeData IsNot Model.Nodes.Document OrElse Not CType(newNodeData, Model.Nodes.Document).IsLinkedDocument OrElse CType(newNodeData, Model.Nodes.Document).LinkType <> Fundamentals.Enums.LinkType.Link Then
+        If TypeOf newNodeData IsNot Model.Nodes.Document OrElse Not CType(newNodeData, Model.Nodes.Document).IsLinkedDocument OrElse CType(newNodeData, Model.Nodes.Document).LinkType <> Fundamentals.Enums.LinkType.URL Then
             Dim imageKey As String = String.Concat(newNodeData.Image.ToString, TreeNodeImageResolution.ToString)
             Dim image As Drawing.Bitmap
             If Not Me.TreeControl.ImageList.Images.ContainsKey(imageKey) Then

@@ -93,7 +93,7 @@ Public Class PublisherSelector
                 If ((_OldPublisherType <> PublisherType.ModelWorkflowRole) AndAlso (_OldPublisherType <> PublisherType.SpecificPerson)) Then
                     Me.UserPickerControl.Clear()
                     Me.UserPickerControl.Visible = True
-                    Me.PublishedByLabelX.Text = Label.GetLabel("@General_SelectPerson")
+                    Me.PublishedByLabelX.Text = Fundamentals.Label.GetLabel("@General_SelectPerson")
                 End If
                 ' This runs even when the family is unchanged, so the other sub-controls stay
                 ' cleared.
@@ -111,7 +111,7 @@ Public Class PublisherSelector
                 If ((_OldPublisherType <> PublisherType.SpecificGroup) AndAlso (_OldPublisherType <> PublisherType.ModelWorkflowRoleGroup)) Then
                     Me.UserGroupControl.Clear()
                     Me.UserGroupControl.Visible = True
-                    Me.PublishedByLabelX.Text = Label.GetLabel("@General_SelectUserGroup")
+                    Me.PublishedByLabelX.Text = Fundamentals.Label.GetLabel("@General_SelectUserGroup")
                     HideControls(DisplayMode.UserGroupSelector)
                 End If
             Case PublisherType.ModelWorkflowField
@@ -146,7 +146,7 @@ Public Class PublisherSelector
         Next
 
         Me.PublishedByComboBoxEx.Visible = True
-        Me.PublishedByLabelX.Text = Label.GetLabel("@General_SelectMetafield")
+        Me.PublishedByLabelX.Text = Fundamentals.Label.GetLabel("@General_SelectMetafield")
         HideControls(DisplayMode.Picker)
     End Sub
 
@@ -498,10 +498,10 @@ Public Class PublisherSelector
 
                 Case [PublisherType].ModelWorkflowEmailAddress
                     ' The identifier may hold several addresses separated by ';'.
-                    If Web.IsValidEmailList(PublisherIdentifier, ";"c) Then
+                    If Fundamentals.Constants.Web.IsValidEmailList(PublisherIdentifier, ";"c) Then
                         Return True
                     Else
-                        ErrorMessage = Label.GetLabel("@General_EmailWrongFormat")
+                        ErrorMessage = Fundamentals.Label.GetLabel("@General_EmailWrongFormat")
                         Return False
                     End If
                 Case PublisherType.None

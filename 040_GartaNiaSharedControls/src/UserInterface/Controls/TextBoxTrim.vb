@@ -5,7 +5,7 @@ Namespace UserInterface.Controls
     ''' <summary>
     ''' Textbox with trim facilities
     ''' </summary>
-    Public Class TextBoxTrim
+    Partial Public Class TextBoxTrim
         Inherits System.Windows.Forms.TextBox
         Implements IErrorProvider
 
