@@ -20,22 +20,22 @@ Public Class ExternalProgram
 
 #Region " Private Fields "
 
-    <Xml.Serialization.XmlIgnore()> _
+    <System.Xml.Serialization.XmlIgnore()> _
     <System.ComponentModel.Browsable(False)> _
     <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)> _
     Private _ExternalExecutionList As ExternalExecutionList
 
-    <Xml.Serialization.XmlIgnore()> _
+    <System.Xml.Serialization.XmlIgnore()> _
     <System.ComponentModel.Browsable(False)> _
     <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)> _
     Private _UserName As String
 
-    <Xml.Serialization.XmlIgnore()> _
+    <System.Xml.Serialization.XmlIgnore()> _
     <System.ComponentModel.Browsable(False)> _
     <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)> _
     Private _Password As String
 
-    <Xml.Serialization.XmlIgnore()> _
+    <System.Xml.Serialization.XmlIgnore()> _
     <System.ComponentModel.Browsable(False)> _
     <System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)> _
     Private _UseCurrentUser As Boolean
