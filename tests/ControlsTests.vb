@@ -85,4 +85,19 @@ Public Class ControlsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub MandatoryTextIsTrimmedAndChecked()
+        Using form As New Form(), errors As New ErrorProvider()
+            Dim box As New GartaNia.SharedControls.UserInterface.Controls.TextBoxTrim With {.IsMandatory = True, .ErrorProvider = errors, .UserFriendlyName = "Title"}
+            box.ErrorProviderControl = box
+            form.Controls.Add(box)
+            box.Text = "  Offer  "
+            Assert.True(GartaNia.SharedControls.UserInterface.Controls.TextBoxTrim.MandatoryValidatingTextBoxTrim(box))
+            Assert.Equal("Offer", box.Text)
+            box.Text = "   "
+            Assert.False(GartaNia.SharedControls.UserInterface.Controls.TextBoxTrim.MandatoryValidatingTextBoxTrim(box))
+            Assert.NotEqual("", errors.GetError(box))
+        End Using
+    End Sub
+
 End Class

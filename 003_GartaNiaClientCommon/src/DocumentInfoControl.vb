@@ -142,9 +142,9 @@ Public Class DocumentInfoControl
             ' Anything other than a checked draft, including neither option checked, reports a
             ' published version.
             If CreateDraftRadioButton.Checked Then
-                value = Global.GartaNia.Fundamentals.Enums.CreateDocumentType.As_Draft
+                value = Global.GartaNia.Fundamentals.Enums.CreateDocumentType.Draft
             Else
-                value = Global.GartaNia.Fundamentals.Enums.CreateDocumentType.As_Published_Version
+                value = Global.GartaNia.Fundamentals.Enums.CreateDocumentType.Publish
             End If
             Return value
         End Get
@@ -228,13 +228,13 @@ Public Class DocumentInfoControl
             If DocumentDirectionComboBox.SelectedIndex > 0 AndAlso DocumentDirectionComboBox.SelectedValue IsNot Nothing Then
                 Dim actionType As Fundamentals.Model.DocumentDirection = DocumentDirectionComboBox.SelectedItem
                 ' The Undefined direction never suggests locking.
-                If actionType.DocumentDirection = Fundamentals.Enums.DocumentDirection.Undefined Then
-                    suggestion = DocumentDirectionLockSuggestion.DoesntMatter
+                If actionType.DocumentDirection = Fundamentals.Enums.DocumentDirection.None Then
+                    suggestion = DocumentDirectionLockSuggestion.NoLock
                 Else
                     suggestion = actionType.LockSuggestion
                 End If
             Else
-                suggestion = DocumentDirectionLockSuggestion.DoesntMatter
+                suggestion = DocumentDirectionLockSuggestion.NoLock
             End If
             Return suggestion
         End Get
@@ -502,7 +502,7 @@ Public Class DocumentInfoControl
             ' 0 so that index 0 means "no direction".
             Dim localProvider = MyApplication.Provider.Clone
             Dim documentDirections = Fundamentals.Model.DocumentDirection.LoadAll(localProvider)
-            documentDirections.Insert(0, New Fundamentals.Model.DocumentDirection(localProvider) With {.DocumentDirection = Fundamentals.Enums.DocumentDirection.Undefined})
+            documentDirections.Insert(0, New Fundamentals.Model.DocumentDirection(localProvider) With {.DocumentDirection = Fundamentals.Enums.DocumentDirection.None})
             If localProvider IsNot Nothing Then
                 localProvider.Dispose()
             End If
@@ -594,8 +594,8 @@ Public Class DocumentInfoControl
         Dim totalyRightToPublish As Boolean
         Try
             CheckPermissionsForVersionsRadioButtons(totalyRightToPublish, totalyRightToDraftOrCreateMinorVersion)
-            CreateDraftRadioButton.Enabled = totalyRightToDraftOrCreateMinorVersion AndAlso CheckinVersionSuggestion <> DocumentDirectionCheckinSuggestion.OnlyCreateNewMajorVersion
-            CreatePublishedRadioButton.Enabled = totalyRightToPublish AndAlso CheckinVersionSuggestion <> DocumentDirectionCheckinSuggestion.OnlyCreateNewMinorVersion
+            CreateDraftRadioButton.Enabled = totalyRightToDraftOrCreateMinorVersion AndAlso CheckinVersionSuggestion <> DocumentDirectionCheckinSuggestion.ForcedPublish
+            CreatePublishedRadioButton.Enabled = totalyRightToPublish AndAlso CheckinVersionSuggestion <> DocumentDirectionCheckinSuggestion.ForcedDraft
             ' The comment box is usable when either kind of version may be created.
             CommentTextBox.Enabled = If(totalyRightToDraftOrCreateMinorVersion, True, totalyRightToPublish)
             If Not (CreateDraftRadioButton.Enabled) Then
@@ -626,17 +626,17 @@ Public Class DocumentInfoControl
             CreateDraftRadioButton.Enabled = totalyRightToDraftOrCreateMinorVersion
             CreatePublishedRadioButton.Enabled = totalyRightToPublish
             Select Case CheckinVersionSuggestion
-                Case DocumentDirectionCheckinSuggestion.PreferCreateNewMinorVersion
+                Case DocumentDirectionCheckinSuggestion.RecommendedDraft
                     CreatePublishedRadioButton.Checked = (totalyRightToPublish AndAlso Not totalyRightToDraftOrCreateMinorVersion)
                     CreateDraftRadioButton.Checked = totalyRightToDraftOrCreateMinorVersion
-                Case DocumentDirectionCheckinSuggestion.PreferCreateNewMajorVersion
+                Case DocumentDirectionCheckinSuggestion.RecommendedPublish
                     CreateDraftRadioButton.Checked = (totalyRightToDraftOrCreateMinorVersion AndAlso Not totalyRightToPublish)
                     CreatePublishedRadioButton.Checked = totalyRightToPublish
-                Case DocumentDirectionCheckinSuggestion.OnlyCreateNewMinorVersion
+                Case DocumentDirectionCheckinSuggestion.ForcedDraft
                     CreateDraftRadioButton.Checked = totalyRightToDraftOrCreateMinorVersion
                     CreatePublishedRadioButton.Enabled = False
                     CreatePublishedRadioButton.Checked = False
-                Case DocumentDirectionCheckinSuggestion.OnlyCreateNewMajorVersion
+                Case DocumentDirectionCheckinSuggestion.ForcedPublish
                     CreatePublishedRadioButton.Checked = totalyRightToPublish
                     CreateDraftRadioButton.Enabled = False
                     CreateDraftRadioButton.Checked = False
@@ -726,19 +726,19 @@ Public Class DocumentInfoControl
     Private Sub DefineLockCheckBoxState()
         With LockCheckbox
             Select Case LockSuggestion
-                Case DocumentDirectionLockSuggestion.DoesntMatter
+                Case DocumentDirectionLockSuggestion.NoLock
                     .Visible = False
                     .Checked = False
                     .Enabled = False
-                Case DocumentDirectionLockSuggestion.ShowUnchecked
+                Case DocumentDirectionLockSuggestion.NotRecommendedLock
                     .Visible = True
                     .Checked = False
                     .Enabled = AllowLock
-                Case DocumentDirectionLockSuggestion.ShowChecked
+                Case DocumentDirectionLockSuggestion.RecommendedLock
                     .Visible = True
                     .Checked = True
                     .Enabled = AllowLock
-                Case DocumentDirectionLockSuggestion.Force
+                Case DocumentDirectionLockSuggestion.ForcedLock
                     .Visible = True
                     .Checked = True
                     .Enabled = False

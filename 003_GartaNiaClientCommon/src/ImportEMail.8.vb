@@ -436,19 +436,19 @@ Partial Public Class ImportEMail
     Private Sub DefineLockCheckBoxState(ByVal lockSuggestion As DocumentDirectionLockSuggestion)
         With LockCheckBox
             Select Case lockSuggestion
-                Case DocumentDirectionLockSuggestion.None
+                Case DocumentDirectionLockSuggestion.NoLock
                     .Visible = False
                     .Checked = False
                     .Enabled = False
-                Case DocumentDirectionLockSuggestion.Unlocked
+                Case DocumentDirectionLockSuggestion.NotRecommendedLock
                     .Visible = True
                     .Checked = False
                     .Enabled = True
-                Case DocumentDirectionLockSuggestion.Locked
+                Case DocumentDirectionLockSuggestion.RecommendedLock
                     .Visible = True
                     .Checked = True
                     .Enabled = True
-                Case DocumentDirectionLockSuggestion.AlwaysLocked
+                Case DocumentDirectionLockSuggestion.ForcedLock
                     .Visible = True
                     .Checked = True
                     .Enabled = False

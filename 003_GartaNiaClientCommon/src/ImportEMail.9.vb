@@ -64,7 +64,7 @@ Partial Public Class ImportEMail
                             emailItem.Document.Locked = False
                             ' Locked is reset first, so with LockSuggestion None every item ends
                             ' up unlocked whatever the checkbox shows.
-                            If DocReceipt Is Nothing OrElse (DocReceipt IsNot Nothing AndAlso DocReceipt.LockSuggestion <> DocumentDirectionLockSuggestion.None) Then
+                            If DocReceipt Is Nothing OrElse (DocReceipt IsNot Nothing AndAlso DocReceipt.LockSuggestion <> DocumentDirectionLockSuggestion.NoLock) Then
                                 emailItem.Document.Locked = LockCheckBox.Checked
                             End If
                         End If
@@ -76,7 +76,7 @@ Partial Public Class ImportEMail
                 For Each attachment As OutlookDocumentAttachmentClass In AllAttachmentList
                     attachment.Document.DocumentDirection = CType(DocumentDirectionComboBoxEx.SelectedIndex, DocumentDirectionEnum)
                     attachment.Document.Locked = False
-                    If DocReceipt Is Nothing OrElse (DocReceipt IsNot Nothing AndAlso DocReceipt.LockSuggestion <> DocumentDirectionLockSuggestion.None) Then
+                    If DocReceipt Is Nothing OrElse (DocReceipt IsNot Nothing AndAlso DocReceipt.LockSuggestion <> DocumentDirectionLockSuggestion.NoLock) Then
                         attachment.Document.Locked = LockCheckBox.Checked
                     End If
                 Next
@@ -86,7 +86,7 @@ Partial Public Class ImportEMail
                     For Each composeItem As ComposePdf.ComposePdfOutputItem In GlobalComposePdfObject.OutputItems
                         composeItem.Document.DocumentDirection = CType(DocumentDirectionComboBoxEx.SelectedIndex, DocumentDirectionEnum)
                         composeItem.Document.Locked = False
-                        If DocReceipt Is Nothing OrElse (DocReceipt IsNot Nothing AndAlso DocReceipt.LockSuggestion <> DocumentDirectionLockSuggestion.None) Then
+                        If DocReceipt Is Nothing OrElse (DocReceipt IsNot Nothing AndAlso DocReceipt.LockSuggestion <> DocumentDirectionLockSuggestion.NoLock) Then
                             composeItem.Document.Locked = LockCheckBox.Checked
                         End If
                     Next

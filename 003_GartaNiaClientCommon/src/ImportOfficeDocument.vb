@@ -1197,7 +1197,7 @@ Public Class ImportOfficeDocument
                 createDocumentType = Me.DocumentInfoControl.CreateDocumentType
                 ' A minor-version import starts at 0.1. Every other type starts at 1.0 and
                 ' also gets a published date from the file.
-                If createDocumentType = Fundamentals.Enums.CreateDocumentType.MinorVersion Then
+                If createDocumentType = Fundamentals.Enums.CreateDocumentType.Draft Then
                     Me.Document.LatestVersion.MinorVersion = 1
                     Me.Document.LatestVersion.MajorVersion = 0
                 Else

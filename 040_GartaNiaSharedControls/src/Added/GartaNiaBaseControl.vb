@@ -35,5 +35,12 @@ Namespace Global.GartaNia.Client
             End While
             Return Nothing
         End Function
+
+        ''' <summary>The client's standard font (Segoe UI 9 pt) for labels the controls set in code.</summary>
+        Protected ReadOnly Property SegoeFont As System.Drawing.Font
+            Get
+                Return New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point)
+            End Get
+        End Property
     End Class
 End Namespace

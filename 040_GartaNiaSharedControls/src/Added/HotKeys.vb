@@ -24,5 +24,25 @@ Namespace Global.GartaNia.Client.UserInterface.Forms
                 item.Shortcuts.Add(CType(keys, DevComponents.DotNetBar.eShortcut))
             End If
         End Sub
+
+        ''' <summary>Puts the action's shortcut on item (as SetShortCut) and adds it to the tooltip.</summary>
+        Public Shared Sub SetShortCutAndRewriteToolTip(item As DevComponents.DotNetBar.BaseItem, action As Fundamentals.Model.HotKeys.HotKey.HotKeyAction)
+            SetShortCut(item, action)
+            RewriteToolTipByActionWithoutSetShortcut(item, action)
+        End Sub
+
+        ''' <summary>Writes the action's shortcut after the item's text in its tooltip, leaving the item's shortcuts alone.</summary>
+        Public Shared Sub RewriteToolTipByActionWithoutSetShortcut(item As DevComponents.DotNetBar.BaseItem, action As Fundamentals.Model.HotKeys.HotKey.HotKeyAction)
+            If item Is Nothing Then
+                Return
+            End If
+            Dim keys As System.Windows.Forms.Keys = Fundamentals.Model.HotKeys.HotKey.GetShortCut(action)
+            Dim text As String = If(String.IsNullOrEmpty(item.Text), item.Tooltip, item.Text)
+            If keys <> System.Windows.Forms.Keys.None Then
+                item.Tooltip = String.Format("{0} ({1})", text, New System.Windows.Forms.KeysConverter().ConvertToString(keys))
+            Else
+                item.Tooltip = text
+            End If
+        End Sub
     End Class
 End Namespace

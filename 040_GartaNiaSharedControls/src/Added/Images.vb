@@ -26,5 +26,12 @@ Namespace Global.GartaNia.Client
             Next
             Return If(name = "Normal", 24, 16)
         End Function
+
+        ''' <summary>The image as an icon of the size its resolution names (see GetBitmap).</summary>
+        Public Shared Function GetBitIcon(image As Fundamentals.Enums.Images, Optional resolution As Fundamentals.Enums.ImageResolution = Fundamentals.Enums.ImageResolution.r16x16) As System.Drawing.Icon
+            Using bitmap As System.Drawing.Bitmap = GetBitmap(image, resolution)
+                Return CType(System.Drawing.Icon.FromHandle(bitmap.GetHicon()).Clone(), System.Drawing.Icon)
+            End Using
+        End Function
     End Class
 End Namespace

@@ -80,5 +80,72 @@ Namespace Global.GartaNia.Client.Common
             End Try
             Return System.Drawing.SystemIcons.Application
         End Function
+
+        ' ---- members the parts above 040 (003, 008, 014, 015) call; proposed by the 003 helper ----
+        Private Shared _ApplicationUserPreferences As Global.GartaNia.Fundamentals.Model.Preferences.ApplicationUserPreferences
+
+        ''' <summary>The preferences of the signed-in user (style, preview, ...), loaded on first use unless the program set them.</summary>
+        Public Shared Property ApplicationUserPreferences As Global.GartaNia.Fundamentals.Model.Preferences.ApplicationUserPreferences
+            Get
+                If _ApplicationUserPreferences Is Nothing AndAlso Provider IsNot Nothing Then
+                    _ApplicationUserPreferences = Global.GartaNia.Fundamentals.Model.Preferences.ApplicationUserPreferences.LoadByUserIdNew(Provider, Provider.UserId)
+                End If
+                Return _ApplicationUserPreferences
+            End Get
+            Set(value As Global.GartaNia.Fundamentals.Model.Preferences.ApplicationUserPreferences)
+                _ApplicationUserPreferences = value
+            End Set
+        End Property
+
+        ''' <summary>The name of this GartaNia installation; names the program's AppData folders.</summary>
+        Public Shared Property GartaNiaInstanceName As String = "GartaNia"
+
+        ''' <summary>The signed-in user's GartaNia home folder (created on first use).</summary>
+        Public Shared ReadOnly Property CurrentUserHomeDirectory As String
+            Get
+                Dim folder As String = System.IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), GartaNiaInstanceName)
+                System.IO.Directory.CreateDirectory(folder)
+                Return folder
+            End Get
+        End Property
+
+        ''' <summary>A full path for a report file in the program's report folder (created on first use).</summary>
+        Public Shared Function GetReportFullPath(fileName As String) As String
+            Dim folder As String = System.IO.Path.Combine(System.IO.Path.GetTempPath(), GartaNiaInstanceName, "Reports")
+            System.IO.Directory.CreateDirectory(folder)
+            Return System.IO.Path.Combine(folder, fileName)
+        End Function
+
+        ''' <summary>Replaces the provider by a fresh one for the same session (after a lost connection).</summary>
+        Public Shared Sub RecreateProvider()
+            If Provider IsNot Nothing Then
+                Provider = Provider.Clone()
+            End If
+        End Sub
+
+        ''' <summary>Closes the feature advertisement window; this build shows none.</summary>
+        Public Shared Sub CloseFeatureAd()
+        End Sub
+
+        ''' <summary>
+        ''' Shows an object form (a file form) modally; when it closes with OK and afterSave is given,
+        ''' afterSave gets the saved file (the form's File) and the tree node it was opened under.
+        ''' </summary>
+        Public Shared Function OpenGartaniaObjectDocument(controlName As String, innerControl As System.Windows.Forms.Control, controlLabel As String, owner As System.Windows.Forms.Form,
+                                                          openerType As Integer, argument1 As Object, argument2 As Object, isModal As Boolean, argument3 As Object,
+                                                          parentTreeNode As DevComponents.AdvTree.Node, afterSave As Action(Of Global.GartaNia.Fundamentals.Model.File, DevComponents.AdvTree.Node)) As System.Windows.Forms.DialogResult
+            Using host As New System.Windows.Forms.Form() With {.Text = controlLabel, .ShowInTaskbar = False, .StartPosition = System.Windows.Forms.FormStartPosition.CenterParent}
+                host.Tag = controlName
+                host.ClientSize = New System.Drawing.Size(Math.Max(innerControl.Width, 400), Math.Max(innerControl.Height, 300))
+                innerControl.Dock = System.Windows.Forms.DockStyle.Fill
+                host.Controls.Add(innerControl)
+                Dim result As System.Windows.Forms.DialogResult = host.ShowDialog(If(owner, System.Windows.Forms.Form.ActiveForm))
+                host.Controls.Remove(innerControl)
+                If result = System.Windows.Forms.DialogResult.OK AndAlso afterSave IsNot Nothing Then
+                    afterSave(TryCast(CallByName(innerControl, "File", CallType.Get), Global.GartaNia.Fundamentals.Model.File), parentTreeNode)
+                End If
+                Return result
+            End Using
+        End Function
     End Class
 End Namespace
