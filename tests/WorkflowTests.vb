@@ -13,4 +13,13 @@ Public Class WorkflowTests
         Assert.Equal("42", changed.PropertyValue)
     End Sub
 
+    <Fact>
+    Public Sub ActivityPropertiesCarryTheSystemPrefix()
+        Dim name = Global.GartaNia.Workflow.Common.GartaNiaField.AddPrefixToActivityProperty("approverId")
+        Assert.True(Global.GartaNia.Workflow.Common.GartaNiaField.IsSystemActivityProperty(name))
+        Assert.False(Global.GartaNia.Workflow.Common.GartaNiaField.IsSystemActivityProperty("approverId"))
+        Assert.Equal("approverId", Global.GartaNia.Workflow.Common.GartaNiaField.CutPrefixFromActivityProperty(name))
+        Assert.Equal("Act1_createdObjectId", Global.GartaNia.Workflow.Common.GartaNiaField.GetActivityPropertyName("Act1", "createdObjectId"))
+    End Sub
+
 End Class

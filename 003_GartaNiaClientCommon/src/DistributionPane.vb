@@ -289,9 +289,9 @@ Public Class DistributionPane
                         ' Available, IncorrectADLogin and IncorrectDatabase end the retries at
                         ' once. Any other result sleeps 500 ms and tries again.
                         Exit Sub
-                    ElseIf ConnectionCheckLastResult = Provider.CheckWebServerResult.IncorrectADLogin Then
+                    ElseIf ConnectionCheckLastResult = Provider.CheckWebServerResult.NotAvailableForADUser Then
                         Exit Sub
-                    ElseIf ConnectionCheckLastResult = Provider.CheckWebServerResult.IncorrectDatabase Then
+                    ElseIf ConnectionCheckLastResult = Provider.CheckWebServerResult.DatabaseNotAccessible Then
                         Exit Sub
                     Else
                         Track("ConnectionCheckBackgroundWorker_DoWork. Something is wrong with server(most likely NotAvailable) then we should sleep before the next retry", True)
@@ -319,13 +319,13 @@ Public Class DistributionPane
 
             Case Provider.CheckWebServerResult.Available
                 message = String.Empty
-            Case Provider.CheckWebServerResult.IncorrectDatabase
+            Case Provider.CheckWebServerResult.DatabaseNotAccessible
                 message = "Database is not accessible. Contact administrator for details."
             Case Provider.CheckWebServerResult.NotAvailable
                 message = "Server is not available. Contact administrator for details."
-            Case Provider.CheckWebServerResult.IncorrectADLogin
+            Case Provider.CheckWebServerResult.NotAvailableForADUser
                 message = "Server is not available for current AD user. Contact administrator for details."
-            Case Provider.CheckWebServerResult.IncorrectLogin
+            Case Provider.CheckWebServerResult.NotAvailableForCurrentUser
                 message = "Server is not available for current user. Contact administrator for details."
             Case Else
                 message = "Server is not available. Contact administrator for details."

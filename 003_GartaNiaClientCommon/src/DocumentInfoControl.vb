@@ -86,7 +86,7 @@ Public Class DocumentInfoControl
             If _SelectedNode IsNot Nothing Then
                 ' AllowLock only becomes true through this permission check. Clearing the node
                 ' leaves it Nothing, which AllowLock reads as false.
-                _AllowLock = HasPermissions(_SelectedNode, (Fundamentals.Enums.Function.Document_ChangeLock))
+                _AllowLock = HasPermissions(_SelectedNode, (Fundamentals.Enums.Function.Document_CheckOut))
             Else
                 _AllowLock = Nothing
             End If
@@ -189,7 +189,7 @@ Public Class DocumentInfoControl
             If _DocumentTypes Is Nothing Then
                 ' A missing result becomes an empty list, so callers can use Count without a null
                 ' check.
-                _DocumentTypes = Fundamentals.Model.DocumentType.LoadAllAllowed(MyApplication.Provider, DocumentTypeAccessibility.AllowedForUser, True, Nothing)
+                _DocumentTypes = Fundamentals.Model.DocumentType.LoadAllAllowed(MyApplication.Provider, DocumentTypeAccessibility.All, True, Nothing)
                 If _DocumentTypes Is Nothing Then
                     _DocumentTypes = New GartaNiaObjectList(Of Fundamentals.Model.DocumentType)
                 End If
@@ -655,10 +655,10 @@ Public Class DocumentInfoControl
     End Sub
 
     Private Sub CheckPermissionsForVersionsRadioButtons(ByRef allowedToPublish As Boolean, ByRef allowedToDraft As Boolean)
-        Dim allowedToAddVersion As Boolean = HasPermissions(Me.SelectedNode, Fundamentals.Enums.Function.AddNewDocumentVersion)
+        Dim allowedToAddVersion As Boolean = HasPermissions(Me.SelectedNode, Fundamentals.Enums.Function.Document_SaveDocument)
         ' Both rights also require AddNewDocumentVersion. With no node, both come out False.
-        allowedToPublish = allowedToAddVersion AndAlso HasPermissions(Me.SelectedNode, Fundamentals.Enums.Function.PublishVersion)
-        allowedToDraft = allowedToAddVersion AndAlso HasPermissions(Me.SelectedNode, Fundamentals.Enums.Function.AddDraftVersion)
+        allowedToPublish = allowedToAddVersion AndAlso HasPermissions(Me.SelectedNode, Fundamentals.Enums.Function.Document_VersionPublish)
+        allowedToDraft = allowedToAddVersion AndAlso HasPermissions(Me.SelectedNode, Fundamentals.Enums.Function.Document_VersionDraft)
     End Sub
 
     ''' <summary>

@@ -47,9 +47,9 @@ Partial Public Class ImportEMail
                         If needAsk Then
                             Dim msg As String = GetLabel("@SKI_NewPartiesDetected")
                             If MsgBox(msg, MsgBoxStyle.YesNo, GetLabel("@general_gartania")) = MsgBoxResult.Yes Then
-                                Return Part.CopyPartsFromDocumentToParentFile.YES
+                                Return Part.CopyPartsFromDocumentToParentFile.CopyAll
                             Else
-                                Return Part.CopyPartsFromDocumentToParentFile.NO
+                                Return Part.CopyPartsFromDocumentToParentFile.NoCopy
                             End If
                         End If
                     Catch ex As Exception
@@ -62,7 +62,7 @@ Partial Public Class ImportEMail
             Track("GetTypeOfCopyPartsToParentFile.Error: " + ex.ToString)
         End Try
 
-        Return Part.CopyPartsFromDocumentToParentFile.NO
+        Return Part.CopyPartsFromDocumentToParentFile.NoCopy
     End Function
 
     ''' <summary>
@@ -300,7 +300,7 @@ Partial Public Class ImportEMail
             ' Feature usage is tracked at most once per dialog instance, even if the compose
             ' dialog was cancelled.
             If Not ComposePdfFeatureTrackingIsAdded Then
-                FeatureTrack.FeatureTrack.Track(MyApplication.Provider, Feature.FeatureEnum.ComposePdf)
+                FeatureTrack.FeatureTrack.Track(MyApplication.Provider, Feature.FeatureEnum.Outlook_ComposePdf)
                 ComposePdfFeatureTrackingIsAdded = True
             End If
         End If

@@ -238,7 +238,7 @@ Partial Public Class ImportEMail
     Private ReadOnly Property DocumentTypes As GartaNiaObjectList(Of Fundamentals.Model.DocumentType)
         Get
             If _DocumentTypes Is Nothing Then
-                _DocumentTypes = Fundamentals.Model.DocumentType.LoadAllAllowed(MyApplication.Provider, DocumentTypeAccessibility.Create, True, Nothing)
+                _DocumentTypes = Fundamentals.Model.DocumentType.LoadAllAllowed(MyApplication.Provider, DocumentTypeAccessibility.All, True, Nothing)
                 If _DocumentTypes Is Nothing Then
                     _DocumentTypes = New GartaNiaObjectList(Of Fundamentals.Model.DocumentType)
                 End If
@@ -258,7 +258,7 @@ Partial Public Class ImportEMail
                 ' The cache is set to 0 before the setting is read. If CInt throws on a
                 ' non-numeric setting, every later read returns 0 without trying again.
                 _DefaultDocumentTypeId = 0
-                Dim documentTypeId As Integer = CInt(Settings.AllSettings(SettingEnum.DefaultEMailDocumentType).Value.ValueString(TypeSetting.Application, False))
+                Dim documentTypeId As Integer = CInt(Settings.AllSettings(SettingEnum.DefaultEMailDocumentType).Value.ValueString(TypeSetting.AdminSetting, False))
                 If DocumentTypes.Any(Function(o) o.Id = documentTypeId) Then
                     _DefaultDocumentTypeId = documentTypeId
                 End If
@@ -273,7 +273,7 @@ Partial Public Class ImportEMail
                 ' Set to 0 before the read, as in DefaultDocumentTypeId: a failed conversion
                 ' leaves 0 cached for the rest of the form's life.
                 _DefaultAttachmentDocumentTypeId = 0
-                Dim documentTypeId As Integer = CInt(Settings.AllSettings(SettingEnum.DefaultEMailAttachmentDocumentType).Value.ValueString(TypeSetting.Application, False))
+                Dim documentTypeId As Integer = CInt(Settings.AllSettings(SettingEnum.DefaultEMailAttachmentDocumentType).Value.ValueString(TypeSetting.AdminSetting, False))
                 If DocumentTypes.Any(Function(o) o.Id = documentTypeId) Then
                     _DefaultAttachmentDocumentTypeId = documentTypeId
                 End If
@@ -288,7 +288,7 @@ Partial Public Class ImportEMail
                 ' Set to 0 before the read, as in DefaultDocumentTypeId: a failed conversion
                 ' leaves 0 cached for the rest of the form's life.
                 _DefaultDailyMailAttachmentDocumentTypeId = 0
-                Dim documentTypeId As Integer = CInt(Settings.AllSettings(SettingEnum.DefaultDailyMailAttachmentDocumentType).Value.ValueString(TypeSetting.Application, False))
+                Dim documentTypeId As Integer = CInt(Settings.AllSettings(SettingEnum.DefaultDailyMailAttachmentDocumentType).Value.ValueString(TypeSetting.AdminSetting, False))
                 If DocumentTypes.Any(Function(o) o.Id = documentTypeId) Then
                     _DefaultDailyMailAttachmentDocumentTypeId = documentTypeId
                 End If
@@ -312,7 +312,7 @@ Partial Public Class ImportEMail
             ' return No until ForceEMailAttachmentsToBeArchivedSeparatelyReset clears it.
             If Not _ForceEMailAttachmentsToBeArchivedSeparately.HasValue Then
                 _ForceEMailAttachmentsToBeArchivedSeparately = SettingDropDownItemNew.No
-                _ForceEMailAttachmentsToBeArchivedSeparately = CType(Settings.AllSettings(SettingEnum.ForceEMailAttachmentsToBeArchivedSeparately).Value, DropDownValueNew).Value(TypeSetting.Application)
+                _ForceEMailAttachmentsToBeArchivedSeparately = CType(Settings.AllSettings(SettingEnum.ForceEMailAttachmentsToBeArchivedSeparately).Value, DropDownValueNew).Value(TypeSetting.AdminSetting)
             End If
             Return _ForceEMailAttachmentsToBeArchivedSeparately.Value
         End Get

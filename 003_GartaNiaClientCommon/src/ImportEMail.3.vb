@@ -82,13 +82,13 @@ Partial Public Class ImportEMail
         ' the save, action and location columns (read-only, not sortable), so the user cannot
         ' change the per-attachment choice.
         Select Case ForceEMailAttachmentsToBeArchivedSeparately
-            Case eConfidentialSetting.ForceUnchecked, eConfidentialSetting.DefaultUnchecked
+            Case eConfidentialSetting.ForceUnchecked, eConfidentialSetting.Unchecked
                 'Do nothing
             Case eConfidentialSetting.ForceChecked
                 AttachmentsDataGrid.CreateMarkAllCheckbox()
-            Case eConfidentialSetting.DefaultChecked
+            Case eConfidentialSetting.Checked
                 AttachmentsDataGrid.CreateMarkAllCheckbox()
-            Case eConfidentialSetting.ForcedChecking
+            Case eConfidentialSetting.ForceChecked
                 'Hide "Mark all" checkbox and disable column
                 AttachmentsDataGrid.Columns(SaveAttachmentColumn.Index).ReadOnly = True
                 AttachmentsDataGrid.Columns(SaveAttachmentColumn.Index).SortMode = DataGridViewColumnSortMode.NotSortable
@@ -247,7 +247,7 @@ Partial Public Class ImportEMail
 
         ' With the setting forced off, the direction controls and the lock checkbox are hidden,
         ' but the combobox is still filled below.
-        If CInt(CType(Fundamentals.Model.Settings.AllSettings(eSetting.UseDocumentDirection).Value, Fundamentals.Model.Setting.DropDownValueNew).Value) = eConfidentialSetting.ForceUnchecked Then
+        If CInt(CType(Fundamentals.Model.Settings.AllSettings(eSetting.EnableDocumentDirections).Value, Fundamentals.Model.Setting.DropDownValueNew).Value) = eConfidentialSetting.ForceUnchecked Then
             DocumentDirectionComboBoxEx.Visible = False
             DocumentDirectionLabelX.Visible = False
             LockCheckBox.Visible = False
@@ -394,18 +394,18 @@ Partial Public Class ImportEMail
                     End If
                     ' Shortcut nodes only need ChangeShortcutParent; the create and modify rules
                     ' below apply to other nodes.
-                    If tocheck.NodeKind = eNodeKind.ShortcutNode Then
-                        If Not locPermission.HasPermission(eFunction.ChangeShortcutParent) Then
+                    If tocheck.NodeKind = eNodeKind.Shortcut Then
+                        If Not locPermission.HasPermission(eFunction.ShortcutChange) Then
                             msgError = Label.GetLabel("@General_NoPermissionForShortcutInLocationX", tocheck.Name)
                             Return False
                         End If
                     Else
-                        If Not locPermission.HasPermission(eFunction.CreateNewDocumentAndUploadAttachment) Then
+                        If Not locPermission.HasPermission(eFunction.Document_Create) Then
                             msgError = Label.GetLabel("@General_NoPermissionToCreateDocuments", tocheck.Name)
                             Return False
                         End If
                         ' Either ModifyDocument or ImportEmail is enough; only lacking both fails.
-                        If Not locPermission.HasPermission(eFunction.ModifyDocument) AndAlso Not locPermission.HasPermission(eFunction.ImportEmail) Then
+                        If Not locPermission.HasPermission(eFunction.Document_EditProperties) AndAlso Not locPermission.HasPermission(eFunction.MailList_ImportDocuments) Then
                             msgError = Label.GetLabel("@General_NoPermissionInLocationX", tocheck.Name)
                             Return False
                         End If

@@ -455,7 +455,7 @@ Partial Public Class ImportEMail
                     Dim tmpNode As NodeBase = CheckedNodes(0)
                     item.DocumentVersionUpdateInfo = DocumentVersionUpdateInfoCache.GetDocumentsInformationByName(MyApplication.Provider, item.Document.Title, item.Document.Extension, tmpNode.GetFileId(), tmpNode.Id, tmpNode.NodeType, "")
 
-                    Dim autoVersionOutlookSetting = CType(GartaNia.Fundamentals.Model.Settings.AllSettings(Setting.SettingEnum.UpdateDocuments_NewVersionProcessingMode_OL).Value, Setting.DropDownValueNew).Value(Setting.TypeSetting.Current)
+                    Dim autoVersionOutlookSetting = CType(GartaNia.Fundamentals.Model.Settings.AllSettings(Setting.SettingEnum.UpdateDocuments_NewVersionProcessingMode_OL).Value, Setting.DropDownValueNew).Value(Setting.TypeSetting.UserSetting)
 
                     ' Every condition must hold: a match, automatic versioning, a real document
                     ' id, publish and create permission, and the document neither locked nor

@@ -383,9 +383,9 @@ Partial Public Class ImportEMail
     Private Sub AssignPermissions()
         Try
             Dim oCurrentUser As Fundamentals.Model.Users.User = DirectCast(MyApplication.Provider, ModelProvider).CurrentUser
-            If Not IO.Directory.Exists(oCurrentUser.RealHomeDirectory) Then
-                IO.Directory.CreateDirectory(oCurrentUser.RealHomeDirectory)
-                IO.Directory.CreateDirectory(oCurrentUser.HomeDirectoryReadOnly)
+            If Not System.IO.Directory.Exists(oCurrentUser.RealHomeDirectory) Then
+                System.IO.Directory.CreateDirectory(oCurrentUser.RealHomeDirectory)
+                System.IO.Directory.CreateDirectory(oCurrentUser.HomeDirectoryReadOnly)
                 Dim objFsar As New Security.AccessControl.FileSystemAccessRule(DirectCast(MyApplication.Provider, ModelProvider).CurrentUser.Domain & "\" & DirectCast(MyApplication.Provider, ModelProvider).CurrentUser.Account,
                                                                            Security.AccessControl.FileSystemRights.FullControl,
                                                                            Security.AccessControl.InheritanceFlags.ContainerInherit Or Security.AccessControl.InheritanceFlags.ObjectInherit,

@@ -375,7 +375,7 @@ Public Class ImportOfficeDocument
         If SelectedNode Is Nothing Then Return False
         If SelectedNode.LockedOrParentFileLocked Then Return False
         If TypeOf SelectedNode Is Nodes.FileFolder Then
-            If CType(SelectedNode, Nodes.FileFolder).FolderType <> Fundamentals.Model.FileFolder.FolderTypes.NormalFolder Then
+            If CType(SelectedNode, Nodes.FileFolder).FolderType <> Fundamentals.Model.FileFolder.FolderTypes.Regular Then
                 Return False
             Else
                 Return True
@@ -758,7 +758,7 @@ Public Class ImportOfficeDocument
         Me.DocumentExplorer.FileStatusId = 0
         Me.DocumentExplorer.Font = New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(204, Byte))
         Me.DocumentExplorer.IsClickedOnFreeSpace = False
-        Me.DocumentExplorer.FolderType = Fundamentals.Model.FileFolder.FolderTypes.NormalFolder
+        Me.DocumentExplorer.FolderType = Fundamentals.Model.FileFolder.FolderTypes.Regular
         Me.DocumentExplorer.IsOpenedFromFavouriteTab = False
         Me.DocumentExplorer.LastRow = -1
         Me.DocumentExplorer.Location = New System.Drawing.Point(522, 0)
@@ -986,11 +986,11 @@ Public Class ImportOfficeDocument
             End If
             newFileFolder.ParentType = SelectedNode.NodeType
             If sender Is NewMediaFolderButton Then
-                newFileFolder.FolderType = Fundamentals.Model.FileFolder.FolderTypes.MediaFolder
+                newFileFolder.FolderType = Fundamentals.Model.FileFolder.FolderTypes.Media
             ElseIf sender Is NewEmailFolderButton Then
-                newFileFolder.FolderType = Fundamentals.Model.FileFolder.FolderTypes.EmailFolder
+                newFileFolder.FolderType = Fundamentals.Model.FileFolder.FolderTypes.Email
             Else
-                newFileFolder.FolderType = Fundamentals.Model.FileFolder.FolderTypes.NormalFolder
+                newFileFolder.FolderType = Fundamentals.Model.FileFolder.FolderTypes.Regular
             End If
 
             Dim res As System.Windows.Forms.DialogResult = System.Windows.Forms.DialogResult.Cancel
@@ -1064,7 +1064,7 @@ Public Class ImportOfficeDocument
                 fileFolderEditField.IsOpenedFromOfficeAddIn = True
                 fileFolderEditField.FileFolder = folderToEdit
                 ' The editor is read-only unless the user may create documents in the folder.
-                fileFolderEditField.IsReadOnly = Not CommonFunctions.FileFolderPermission(folderToEdit.Id).HasPermission(Fundamentals.Enums.Function.NewDocument)
+                fileFolderEditField.IsReadOnly = Not CommonFunctions.FileFolderPermission(folderToEdit.Id).HasPermission(Fundamentals.Enums.Function.Document_Create)
                 Dim fullKey As String = "FileFolder_" + Guid.NewGuid().ToString
                 If CommonFunctions.OpenGartaniaObjectDocument(fullKey, fileFolderEditField, GetLabel("@FileFolder")) = System.Windows.Forms.DialogResult.OK Then
                     Dim treeNode As Nodes.FileFolder = fileFolderEditField.FileFolder.CreateNode()
@@ -1107,9 +1107,9 @@ Public Class ImportOfficeDocument
 
 #Region " HotKeys "
     Public Sub SetHotKeys() Implements IHotKeysDefinable.SetHotKeys
-        Client.UserInterface.Forms.HotKeysManager.SetShortCut(Me.NewFileBarButton, HotKeys.HotKey.HotKeyAction.NewFile)
-        Client.UserInterface.Forms.HotKeysManager.SetShortCut(Me.NewFileFolderButton, HotKeys.HotKey.HotKeyAction.NewFileFolder)
-        Client.UserInterface.Forms.HotKeysManager.SetShortCut(Me.PropertiesBarButton, HotKeys.HotKey.HotKeyAction.Edit)
+        Client.UserInterface.Forms.HotKeysManager.SetShortCut(Me.NewFileBarButton, HotKeys.HotKey.HotKeyAction.CreateFile)
+        Client.UserInterface.Forms.HotKeysManager.SetShortCut(Me.NewFileFolderButton, HotKeys.HotKey.HotKeyAction.CreateFolder)
+        Client.UserInterface.Forms.HotKeysManager.SetShortCut(Me.PropertiesBarButton, HotKeys.HotKey.HotKeyAction.ShowProperties)
     End Sub
 #End Region
 
@@ -1670,7 +1670,7 @@ Public Class ImportOfficeDocument
                     ' Only a failed delete is written to the log.
                     If Not resultOfDeleting Then
                         Dim msgId As String = "13815402"
-                        Fundamentals.Model.Log.LogException.MultipleLog(MyApplication.Provider, msgId, logText, Fundamentals.Model.Log.ExceptionType.FileIOException, False, 3)
+                        Fundamentals.Model.Log.LogException.MultipleLog(MyApplication.Provider, msgId, logText, Fundamentals.Model.Log.ExceptionType.Client, False, 3)
                     End If
                 Catch ex As Exception
                     ' no handling

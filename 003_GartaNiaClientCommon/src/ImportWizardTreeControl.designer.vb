@@ -92,7 +92,7 @@ Partial Class ImportWizardTreeControl
         Me.MainDocumentExplorer.CanGenerateEvent = True
         Me.MainDocumentExplorer.Dock = System.Windows.Forms.DockStyle.Fill
         Me.MainDocumentExplorer.FileStatusId = 0
-        Me.MainDocumentExplorer.FolderType = GartaNia.Fundamentals.Model.FileFolder.FolderTypes.NotSet
+        Me.MainDocumentExplorer.FolderType = GartaNia.Fundamentals.Model.FileFolder.FolderTypes.Undefined
         Me.MainDocumentExplorer.Font = New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(204, Byte))
         Me.MainDocumentExplorer.IsClickedOnFreeSpace = False
         Me.MainDocumentExplorer.IsOpenedFromFavouriteTab = False

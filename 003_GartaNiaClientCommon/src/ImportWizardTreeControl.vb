@@ -550,7 +550,7 @@ Public Class ImportWizardTreeControl
                 ElseIf sender Is EmailFolderCreateToolStripButton Then
                     fileFolder.FolderType = GartaNia.Fundamentals.Model.FileFolder.FolderTypes.EMail
                 Else
-                    fileFolder.FolderType = GartaNia.Fundamentals.Model.FileFolder.FolderTypes.NotSet
+                    fileFolder.FolderType = GartaNia.Fundamentals.Model.FileFolder.FolderTypes.Undefined
                 End If
 
                 Dim DialogResult As DialogResult = Windows.Forms.DialogResult.Cancel
@@ -628,7 +628,7 @@ Public Class ImportWizardTreeControl
                 fileFolderDesign.FileFolder = selectedFolder
                 ' The editor opens in read-only mode when the user lacks EditFolder permission on
                 ' this folder.
-                fileFolderDesign.IsReadOnly = Not CommonFunctions.FileFolderPermission(selectedFolder.Id).HasPermission(Fundamentals.Enums.Function.EditFolder)
+                fileFolderDesign.IsReadOnly = Not CommonFunctions.FileFolderPermission(selectedFolder.Id).HasPermission(Fundamentals.Enums.Function.File_EditFolderProperties)
                 Dim key As String = "FileFolder_" & System.Guid.NewGuid.ToString()
                 If CommonFunctions.OpenGartaniaObjectDocument(key, fileFolderDesign, Label.GetLabel("@FileFolder"), Me.ParentForm) = Windows.Forms.DialogResult.OK Then
                     Dim newFolder As Fundamentals.Model.Nodes.FileFolder = Fundamentals.Model.Nodes.FileFolder.Create(fileFolderDesign.FileFolder)
@@ -707,7 +707,7 @@ Public Class ImportWizardTreeControl
         Dim selectedFolder As Fundamentals.Model.OUFolder = Fundamentals.Model.OUFolder.LoadById(MyApplication.Provider, CType(FileLocationTreeView.SelectedNode.Tag, Fundamentals.Model.Nodes.NodeBase).Id, False)
         If selectedFolder IsNot Nothing Then
             Dim fileFolderDesign As New Client.UserInterface.OUFolder.OUFolderEditField(selectedFolder)
-            fileFolderDesign.IsReadOnly = Not CommonFunctions.OuFolderPermission(selectedFolder.OUFolderId).HasPermission(Fundamentals.Enums.Function.EditOuFolder)
+            fileFolderDesign.IsReadOnly = Not CommonFunctions.OuFolderPermission(selectedFolder.OUFolderId).HasPermission(Fundamentals.Enums.Function.OUFolder_Edit)
             Dim key As String = "FileFolder_" & System.Guid.NewGuid.ToString()
             If CommonFunctions.OpenGartaniaObjectDocument(key, fileFolderDesign, Label.GetLabel("@OUFolder"), Nothing) = Windows.Forms.DialogResult.OK Then
                 FileLocationTreeView.UpdateNode(FileLocationTreeView.SelectedNode, Fundamentals.Model.Nodes.OUFolder.Create(fileFolderDesign.OUFolder))
@@ -1235,7 +1235,7 @@ Public Class ImportWizardTreeControl
         If Not newIsShortcutState Then
             node.Cells(0).Images.Image = My.Resources.Square_16x16
             If nodeModel IsNot Nothing Then
-                nodeModel.NodeKind = Fundamentals.Enums.NodeKind.DefaultNodeKind
+                nodeModel.NodeKind = Fundamentals.Enums.NodeKind.None
             End If
         Else
             node.Cells(0).Images.Image = My.Resources.ShortCut_16x16
@@ -1280,11 +1280,11 @@ Public Class ImportWizardTreeControl
     Private Sub SetHotKeys() Implements Client.UserInterface.Forms.IHotKeysDefinable.SetHotKeys
 
         Client.UserInterface.Forms.HotKeysManager.SetShortCutAndRewriteToolTip(FileCreateToolStripButton, Fundamentals.Model.HotKeys.HotKey.HotKeyAction.CreateFile)
-        Client.UserInterface.Forms.HotKeysManager.SetShortCutAndRewriteToolTip(FileFolderCreateToolStripButton, Fundamentals.Model.HotKeys.HotKey.HotKeyAction.CreateFileFolder)
-        Client.UserInterface.Forms.HotKeysManager.SetShortCutAndRewriteToolTip(EmailFolderCreateToolStripButton, Fundamentals.Model.HotKeys.HotKey.HotKeyAction.NewEmailFolder)
-        Client.UserInterface.Forms.HotKeysManager.SetShortCutAndRewriteToolTip(PropertiesButtonItem, Fundamentals.Model.HotKeys.HotKey.HotKeyAction.Properties)
+        Client.UserInterface.Forms.HotKeysManager.SetShortCutAndRewriteToolTip(FileFolderCreateToolStripButton, Fundamentals.Model.HotKeys.HotKey.HotKeyAction.CreateFolder)
+        Client.UserInterface.Forms.HotKeysManager.SetShortCutAndRewriteToolTip(EmailFolderCreateToolStripButton, Fundamentals.Model.HotKeys.HotKey.HotKeyAction.CreateEmailFolder)
+        Client.UserInterface.Forms.HotKeysManager.SetShortCutAndRewriteToolTip(PropertiesButtonItem, Fundamentals.Model.HotKeys.HotKey.HotKeyAction.ShowProperties)
         ' Properties gets both calls. The media-folder and cabinet buttons get no hotkey here.
-        Client.UserInterface.Forms.HotKeysManager.SetShortCut(PropertiesButtonItem, Fundamentals.Model.HotKeys.HotKey.HotKeyAction.Properties)
+        Client.UserInterface.Forms.HotKeysManager.SetShortCut(PropertiesButtonItem, Fundamentals.Model.HotKeys.HotKey.HotKeyAction.ShowProperties)
 
     End Sub
 

@@ -63,7 +63,7 @@ Public Class OutlookDocumentEmail
     ''' <summary>
     ''' Unset means not yet read. The property loads the setting once per instance.
     ''' </summary>
-    Private _UniqueDocumentTitlesSetting As GartaNia.Fundamentals.Model.Setting.SettingDropDownItemNew = GartaNia.Fundamentals.Model.Setting.SettingDropDownItemNew.Unset
+    Private _UniqueDocumentTitlesSetting As GartaNia.Fundamentals.Model.Setting.SettingDropDownItemNew = GartaNia.Fundamentals.Model.Setting.SettingDropDownItemNew.NotDefined
     Private _ComposePdfObject As ComposePdfOutlookObject
 
     Private disposedValue As Boolean = False
@@ -172,9 +172,9 @@ Public Class OutlookDocumentEmail
 
     Private ReadOnly Property UniqueDocumentTitlesSetting() As Fundamentals.Model.Setting.SettingDropDownItemNew
         Get
-            If _UniqueDocumentTitlesSetting = Fundamentals.Model.Setting.SettingDropDownItemNew.Unset Then
+            If _UniqueDocumentTitlesSetting = Fundamentals.Model.Setting.SettingDropDownItemNew.NotDefined Then
                 Dim setting = Fundamentals.Model.Settings.AllSettings(Fundamentals.Model.Setting.SettingEnum.UniqueDocumentTitles).Value
-                _UniqueDocumentTitlesSetting = DirectCast(setting, Model.Setting.DropDownValueNew).Value(Fundamentals.Model.Setting.TypeSetting.Inheritable)
+                _UniqueDocumentTitlesSetting = DirectCast(setting, Model.Setting.DropDownValueNew).Value(Fundamentals.Model.Setting.TypeSetting.AdminSetting)
             End If
 
             Return _UniqueDocumentTitlesSetting
@@ -219,7 +219,7 @@ Public Class OutlookDocumentEmail
     ''' </summary>
     Private Shared ReadOnly Property NeedToCheckPDFPassword() As Boolean
         Get
-            Return DirectCast(Fundamentals.Model.Settings.AllSettings(Fundamentals.Model.Setting.SettingEnum.CheckPDFPassword).Value, Fundamentals.Model.Setting.DropDownValueNew).Value(Fundamentals.Model.Setting.TypeSetting.Inheritable) = Fundamentals.Model.Setting.SettingDropDownItemNew.Yes
+            Return DirectCast(Fundamentals.Model.Settings.AllSettings(Fundamentals.Model.Setting.SettingEnum.CheckPDFPassword).Value, Fundamentals.Model.Setting.DropDownValueNew).Value(Fundamentals.Model.Setting.TypeSetting.AdminSetting) = Fundamentals.Model.Setting.SettingDropDownItemNew.Yes
         End Get
     End Property
 
@@ -556,7 +556,7 @@ Public Class OutlookDocumentEmail
                 ' The action is fixed to NewMajorVersion, so the republish branch below always
                 ' runs.
                 Dim action As Fundamentals.Enums.ActionType = Fundamentals.Enums.ActionType.NewMajorVersion
-                .Save(False, False, False, False, False, False, needVersioning, False, False, False, Fundamentals.Model.Part.Part.CopyPartsFromDocumentToParentFile.DontCopy, False, Integer.MinValue, Fundamentals.Enums.CallerSource.Client)
+                .Save(False, False, False, False, False, False, needVersioning, False, False, False, Fundamentals.Model.Part.Part.CopyPartsFromDocumentToParentFile.NoCopy, False, Integer.MinValue, Fundamentals.Enums.CallerSource.UserInterface)
                 .CheckIn("", action, False, newVersionContent, Fundamentals.Enums.DocumentVersionLogAction.NewVersion, Globalization.CultureInfo.CurrentCulture.Name, True, True, resizeImage, False)
                 If action = Fundamentals.Enums.ActionType.NewMajorVersion OrElse action = Fundamentals.Enums.ActionType.NewMinorVersion Then
                     Try
@@ -1091,7 +1091,7 @@ Public Class OutlookDocumentEmail
                 ' Title uniqueness is not enforced under parent 84 of type EMailFolder, nor when
                 ' the setting is InheritAlways.
                 If parentDocument.ParentId <> 84 OrElse parentDocument.ParentType <> Fundamentals.Enums.NodeType.EMailFolder Then
-                    If Not Me.UniqueDocumentTitlesSetting = GartaNia.Fundamentals.Model.Setting.SettingDropDownItemNew.InheritAlways Then
+                    If Not Me.UniqueDocumentTitlesSetting = GartaNia.Fundamentals.Model.Setting.SettingDropDownItemNew.UniqueDocumentTitles_CanBeEqual Then
                         'the document rename on the server in case the uniqueness is broken.
                         CommonDocumentAction.CheckAndChangeNameIfNeeded(d, Me.UniqueDocumentTitlesSetting)
                     End If
@@ -1204,7 +1204,7 @@ Public Class OutlookDocumentEmail
 
 
             Track("SaveComposePdfDocument. CheckAndChangeNameIfNeeded")
-            If Not Me.UniqueDocumentTitlesSetting = GartaNia.Fundamentals.Model.Setting.SettingDropDownItemNew.InheritAlways Then
+            If Not Me.UniqueDocumentTitlesSetting = GartaNia.Fundamentals.Model.Setting.SettingDropDownItemNew.UniqueDocumentTitles_CanBeEqual Then
                 'the document rename on the server in case the uniqueness is broken.
                 CommonDocumentAction.CheckAndChangeNameIfNeeded(document, Me.UniqueDocumentTitlesSetting)
             End If
@@ -1312,7 +1312,7 @@ Public Class OutlookDocumentEmail
 
             Dim needVersioning As Boolean = (parentDocument.Type <> Fundamentals.Enums.DocumentType.Internal)
             Dim action As Fundamentals.Enums.ActionType = Fundamentals.Enums.ActionType.NewMajorVersion
-            parentDocument.Save(False, False, False, False, False, False, needVersioning, False, False, False, Fundamentals.Model.Part.Part.CopyPartsFromDocumentToParentFile.DontCopy, False, Integer.MinValue, Fundamentals.Enums.CallerSource.Client)
+            parentDocument.Save(False, False, False, False, False, False, needVersioning, False, False, False, Fundamentals.Model.Part.Part.CopyPartsFromDocumentToParentFile.NoCopy, False, Integer.MinValue, Fundamentals.Enums.CallerSource.UserInterface)
             parentDocument.CheckIn("", action, False, newVersionContent, Fundamentals.Enums.DocumentVersionLogAction.NewVersion, Globalization.CultureInfo.CurrentCulture.Name, True, True, False, False)
 
             If action = Fundamentals.Enums.ActionType.NewMajorVersion OrElse action = Fundamentals.Enums.ActionType.NewMinorVersion Then
@@ -1495,7 +1495,7 @@ Public Class OutlookDocumentEmail
             End If
 
             If Not attachment.Attachment.IsEmailAttachment Then
-                If folderType = Fundamentals.Model.FileFolder.FolderTypes.EMails Then
+                If folderType = Fundamentals.Model.FileFolder.FolderTypes.Email Then
                     errorMessage = Label.GetLabel("@General_EmailsOnly")
                     Return False
                 End If
@@ -1543,8 +1543,8 @@ Public Class OutlookDocumentEmail
 
                 If TypeOf pdfOutputItem.ParentNode Is Fundamentals.Model.Nodes.FileFolder AndAlso CType(pdfOutputItem.ParentNode, Fundamentals.Model.Nodes.FileFolder).FolderType = Fundamentals.Model.FileFolder.FolderTypes.Media Then
                     folderType = Fundamentals.Model.FileFolder.FolderTypes.Media
-                ElseIf TypeOf pdfOutputItem.ParentNode Is Fundamentals.Model.Nodes.FileFolder AndAlso CType(pdfOutputItem.ParentNode, Fundamentals.Model.Nodes.FileFolder).FolderType = Fundamentals.Model.FileFolder.FolderTypes.EMails Then
-                    folderType = Fundamentals.Model.FileFolder.FolderTypes.EMails
+                ElseIf TypeOf pdfOutputItem.ParentNode Is Fundamentals.Model.Nodes.FileFolder AndAlso CType(pdfOutputItem.ParentNode, Fundamentals.Model.Nodes.FileFolder).FolderType = Fundamentals.Model.FileFolder.FolderTypes.Email Then
+                    folderType = Fundamentals.Model.FileFolder.FolderTypes.Email
                 End If
             End If
         ElseIf Not pdfOutputItem.Document Is Nothing Then
@@ -1609,7 +1609,7 @@ Public Class OutlookDocumentEmail
         ElseIf TypeOf node Is Fundamentals.Model.Nodes.FileFolder Then
             Return CType(node, Fundamentals.Model.Nodes.FileFolder).FolderType
         ElseIf TypeOf node Is Fundamentals.Model.Nodes.File Then
-            Return Fundamentals.Model.FileFolder.FolderTypes.None
+            Return Fundamentals.Model.FileFolder.FolderTypes.Undefined
         End If
     End Function
     ''' <summary>
@@ -1726,7 +1726,7 @@ Public Class OutlookDocumentEmail
 
 
             Track("SaveDocument2. CheckAndChangeNameIfNeeded")
-            If Not Me.UniqueDocumentTitlesSetting = GartaNia.Fundamentals.Model.Setting.SettingDropDownItemNew.InheritAlways Then
+            If Not Me.UniqueDocumentTitlesSetting = GartaNia.Fundamentals.Model.Setting.SettingDropDownItemNew.UniqueDocumentTitles_CanBeEqual Then
                 'the document rename on the server in case the uniqueness is broken.
                 CommonDocumentAction.CheckAndChangeNameIfNeeded(document, Me.UniqueDocumentTitlesSetting)
             End If

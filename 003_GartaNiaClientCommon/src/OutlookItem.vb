@@ -346,7 +346,7 @@ Public Class OutlookLocation
                 If targFileFolder Is Nothing Then
                     ' A missing pictures folder gets its own message; any other folder type gets
                     ' the general one.
-                    If CType(location, Fundamentals.Model.Nodes.FileFolder).FolderType = Fundamentals.Model.FileFolder.FolderTypes.Pictures Then
+                    If CType(location, Fundamentals.Model.Nodes.FileFolder).FolderType = Fundamentals.Model.FileFolder.FolderTypes.Image Then
                         MyApplication.MsgBox(Label.GetLabel("@importemail_destinationpicturefolderwasnotfound"), MsgBoxStyle.Critical,
                                                              Label.GetLabel("@general_gartania"), Nothing, "")
                     Else

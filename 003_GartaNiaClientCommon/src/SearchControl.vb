@@ -53,7 +53,7 @@ Public Class SearchControl : Implements GartaNia.Client.UserInterface.Forms.IHot
             hkAction = lisKeys(0)
 
             Select Case hkAction
-                Case HotKeyAction.PrimaryControlSearchSearchBtn
+                Case HotKeyAction.QuickSearch
                     RaiseEvent SearchButtonClick(sender, e)
                     ' Keeps the key character out of the text box once the search has been raised.
                     e.SuppressKeyPress = True
@@ -82,7 +82,7 @@ Public Class SearchControl : Implements GartaNia.Client.UserInterface.Forms.IHot
 
     Public Sub SetHotKeys() Implements Client.UserInterface.Forms.IHotKeysDefinable.SetHotKeys
         ' Only the tooltip is updated; the key itself is caught in SearchControl_KeyDown.
-        Client.UserInterface.Forms.HotKeysManager.RewriteToolTipByActionWithoutSetShortcut(SearchButton.MainButton, Fundamentals.Model.HotKeys.HotKey.HotKeyAction.PrimaryControlSearchSearchBtn)
+        Client.UserInterface.Forms.HotKeysManager.RewriteToolTipByActionWithoutSetShortcut(SearchButton.MainButton, Fundamentals.Model.HotKeys.HotKey.HotKeyAction.QuickSearch)
     End Sub
 
     Private Sub AddSubItems()

@@ -56,7 +56,7 @@ Public Class SearchUserControl
         ' the button is enabled, so it raises SearchButtonClick even with empty text.
         If listAction IsNot Nothing AndAlso listAction.Count > 0 Then
             defaultAction = listAction(0)
-            If (defaultAction = Fundamentals.Model.HotKeys.HotKey.HotKeyAction.Search) Then
+            If (defaultAction = Fundamentals.Model.HotKeys.HotKey.HotKeyAction.QuickSearch) Then
                 RaiseEvent SearchButtonClick(sender, e)
                 ' The key is suppressed so the text box does not also receive the hot key.
                 e.SuppressKeyPress = True
@@ -86,7 +86,7 @@ Public Class SearchUserControl
     End Function
 
     Public Sub SetHotKeys() Implements Client.UserInterface.Forms.IHotKeysDefinable.SetHotKeys
-        HotKeysManager.RewriteToolTipByActionWithoutSetShortcut(FileLocationTitleNumberButtonX, Fundamentals.Model.HotKeys.HotKey.HotKeyAction.Search)
+        HotKeysManager.RewriteToolTipByActionWithoutSetShortcut(FileLocationTitleNumberButtonX, Fundamentals.Model.HotKeys.HotKey.HotKeyAction.QuickSearch)
     End Sub
 
     Private Sub SearchUserControl_Load(sender As Object, e As EventArgs) Handles Me.Load

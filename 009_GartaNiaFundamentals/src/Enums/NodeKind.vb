@@ -25,5 +25,13 @@ Public Enum NodeKind
 	OrganizationalUnit = 15 'n/i
 
 	SearchByFreeText = 16
+
+	' Further kinds the client's import tree uses, numbered after the last value in order of first use.
+	Tab = 17
+	Shortcutlist = 18
+	NoArchiveFolder = 19
+	DraggingDummy = 20
+	Folder = 21
+	Shortcut = 22
 End Enum
 End Namespace

@@ -265,7 +265,7 @@ Partial Class SelectParentNodeForAttachment
         Dim selectedBaseNode As Fundamentals.Model.Nodes.NodeBase = selectedTreeNode.Tag
         ' Email-folder status comes from the tree parent, not from the document itself. The same
         ' document can therefore be judged differently depending on where it appears in the tree.
-        Dim parentIsEmailFolder As Boolean = (selectedTreeNode.Parent IsNot Nothing AndAlso selectedTreeNode.Parent.Tag IsNot Nothing AndAlso TypeOf selectedTreeNode.Parent.Tag Is Fundamentals.Model.Nodes.FileFolder AndAlso CType(selectedTreeNode.Parent.Tag, Fundamentals.Model.Nodes.FileFolder).FolderType = Fundamentals.Model.FileFolder.FolderTypes.EmailFolder)
+        Dim parentIsEmailFolder As Boolean = (selectedTreeNode.Parent IsNot Nothing AndAlso selectedTreeNode.Parent.Tag IsNot Nothing AndAlso TypeOf selectedTreeNode.Parent.Tag Is Fundamentals.Model.Nodes.FileFolder AndAlso CType(selectedTreeNode.Parent.Tag, Fundamentals.Model.Nodes.FileFolder).FolderType = Fundamentals.Model.FileFolder.FolderTypes.Email)
 
         ' Every MsgBox in CanSelectDocument and CanSelectParentLocation is raised from here. It
         ' appears while the selection is being evaluated, not when Select is pressed.
@@ -285,12 +285,12 @@ Partial Class SelectParentNodeForAttachment
     Private Function AllowCreateSubFolder(ByVal destinationNode As Fundamentals.Model.Nodes.NodeBase) As Boolean
 
         If TypeOf SelectedNode Is Fundamentals.Model.Nodes.File Then
-            Return DirectCast(Client.CommonFunctions.FilePermission(SelectedNode.Id), Fundamentals.Model.Permission.PermissionHashTable).HasPermission(Fundamentals.Enums.[Function].NewFileFolder) AndAlso
+            Return DirectCast(Client.CommonFunctions.FilePermission(SelectedNode.Id), Fundamentals.Model.Permission.PermissionHashTable).HasPermission(Fundamentals.Enums.[Function].File_CreateFileFolder) AndAlso
            Not DirectCast(SelectedNode, Fundamentals.Model.Nodes.File).Locked
         End If
 
         If TypeOf SelectedNode Is Fundamentals.Model.Nodes.FileFolder Then
-            Return DirectCast(Client.CommonFunctions.FileFolderPermission(SelectedNode.Id), Fundamentals.Model.Permission.PermissionHashTable).HasPermission(Fundamentals.Enums.[Function].NewFileFolder) AndAlso
+            Return DirectCast(Client.CommonFunctions.FileFolderPermission(SelectedNode.Id), Fundamentals.Model.Permission.PermissionHashTable).HasPermission(Fundamentals.Enums.[Function].File_CreateFileFolder) AndAlso
             Not DirectCast(SelectedNode, Fundamentals.Model.Nodes.FileFolder).ParentFileIsLocked
 
         End If
@@ -361,12 +361,12 @@ Partial Class SelectParentNodeForAttachment
 
         ' A new version needs the document to be unlocked and to have NewDocVersion permission.
         ' NewPublishedDoc is checked separately below, so both permissions are required.
-        If docNode.Locked OrElse Not DirectCast(Client.CommonFunctions.DocumentPermission(DirectCast(docNode, Fundamentals.Model.Nodes.NodeBase).Id), Fundamentals.Model.Permission.PermissionHashTable).HasPermission(Fundamentals.Enums.[Function].NewDocVersion) Then
+        If docNode.Locked OrElse Not DirectCast(Client.CommonFunctions.DocumentPermission(DirectCast(docNode, Fundamentals.Model.Nodes.NodeBase).Id), Fundamentals.Model.Permission.PermissionHashTable).HasPermission(Fundamentals.Enums.[Function].Document_SaveDocument) Then
             MsgBox(Label.GetLabel("@general_documentisreadonlyyoucanteditdoc"), MsgBoxStyle.Information, "GartaNia")
             Return False
         End If
 
-        If Not DirectCast(Client.CommonFunctions.DocumentPermission(DirectCast(docNode, Fundamentals.Model.Nodes.NodeBase).Id), Fundamentals.Model.Permission.PermissionHashTable).HasPermission(Fundamentals.Enums.[Function].NewPublishedDoc) Then
+        If Not DirectCast(Client.CommonFunctions.DocumentPermission(DirectCast(docNode, Fundamentals.Model.Nodes.NodeBase).Id), Fundamentals.Model.Permission.PermissionHashTable).HasPermission(Fundamentals.Enums.[Function].Document_VersionPublish) Then
             MsgBox(Label.GetLabel("@General_InsufficientPermissions"), MsgBoxStyle.Information, "GartaNia")
             Return False
         End If
@@ -399,12 +399,12 @@ Partial Class SelectParentNodeForAttachment
                 Return False
             End If
 
-            If Not DirectCast(Client.CommonFunctions.FilePermission(candidateNode.Id), Fundamentals.Model.Permission.PermissionHashTable).HasPermission(Fundamentals.Enums.[Function].NewDocument) Then
+            If Not DirectCast(Client.CommonFunctions.FilePermission(candidateNode.Id), Fundamentals.Model.Permission.PermissionHashTable).HasPermission(Fundamentals.Enums.[Function].Document_Create) Then
                 MsgBox(Label.GetLabel("@General_NoPermissionsToCreateDocumentsInX", New String() {candidateNode.Name}), MsgBoxStyle.Information, "GartaNia")
                 Return False
             End If
 
-            If Not DirectCast(Client.CommonFunctions.FilePermission(candidateNode.Id), Fundamentals.Model.Permission.PermissionHashTable).HasPermission(Fundamentals.Enums.[Function].NewPublishedDoc) Then
+            If Not DirectCast(Client.CommonFunctions.FilePermission(candidateNode.Id), Fundamentals.Model.Permission.PermissionHashTable).HasPermission(Fundamentals.Enums.[Function].Document_VersionPublish) Then
                 MsgBox(Label.GetLabel("@General_NoPermissionsToCreatePublishedDocuments", New String() {candidateNode.Name}), MsgBoxStyle.Information, "GartaNia")
                 Return False
             End If
@@ -432,7 +432,7 @@ Partial Class SelectParentNodeForAttachment
             Dim restrictInsertAttachment As Boolean = False
             ' A media folder accepts only attachments flagged as document media. Every other
             ' folder type leaves this restriction off.
-            If selectedFileFolder.FolderType = Fundamentals.Model.FileFolder.FolderTypes.MediaFolder Then
+            If selectedFileFolder.FolderType = Fundamentals.Model.FileFolder.FolderTypes.Media Then
                 restrictInsertAttachment = Not Attachment.IsDocumentMedia
             End If
 
@@ -441,18 +441,18 @@ Partial Class SelectParentNodeForAttachment
             End If
 
 
-            If Not DirectCast(Client.CommonFunctions.FileFolderPermission(candidateNode.Id), Fundamentals.Model.Permission.PermissionHashTable).HasPermission(Fundamentals.Enums.[Function].NewDocument) Then
+            If Not DirectCast(Client.CommonFunctions.FileFolderPermission(candidateNode.Id), Fundamentals.Model.Permission.PermissionHashTable).HasPermission(Fundamentals.Enums.[Function].Document_Create) Then
                 MsgBox(Label.GetLabel("@General_NoPermissionsToCreateDocumentsInX", New String() {candidateNode.Name}), MsgBoxStyle.Information, "GartaNia")
                 Return False
             End If
 
-            If Not DirectCast(Client.CommonFunctions.FileFolderPermission(candidateNode.Id), Fundamentals.Model.Permission.PermissionHashTable).HasPermission(Fundamentals.Enums.[Function].NewPublishedDoc) Then
+            If Not DirectCast(Client.CommonFunctions.FileFolderPermission(candidateNode.Id), Fundamentals.Model.Permission.PermissionHashTable).HasPermission(Fundamentals.Enums.[Function].Document_VersionPublish) Then
                 MsgBox(Label.GetLabel("@General_NoPermissionsToCreatePublishedDocuments", New String() {candidateNode.Name}), MsgBoxStyle.Information, "GartaNia")
                 Return False
             End If
 
             ' An email folder accepts only .msg or .eml attachments.
-            If DirectCast(candidateNode, Fundamentals.Model.Nodes.FileFolder).FolderType = Fundamentals.Model.FileFolder.FolderTypes.EmailFolder AndAlso Not Gartania.StringHelperFunctions.ExtensionHelper.ContainsExtension("*.msg;*.eml", Attachment.Document.Extension) Then
+            If DirectCast(candidateNode, Fundamentals.Model.Nodes.FileFolder).FolderType = Fundamentals.Model.FileFolder.FolderTypes.Email AndAlso Not Gartania.StringHelperFunctions.ExtensionHelper.ContainsExtension("*.msg;*.eml", Attachment.Document.Extension) Then
                 Return False
             End If
 
@@ -797,7 +797,7 @@ Partial Class SelectParentNodeForAttachment
         Catch ex As Exception
             Try
                 Dim errorText As String = ex.ToString & vbNewLine & Environment.StackTrace
-                Fundamentals.Model.Log.LogException.MultipleLog(MyApplication.Provider, "119298 05", errorText, Fundamentals.Model.Log.ExceptionType.Err, False, 5)
+                Fundamentals.Model.Log.LogException.MultipleLog(MyApplication.Provider, "119298 05", errorText, Fundamentals.Model.Log.ExceptionType.Client, False, 5)
             Catch
             End Try
         End Try

@@ -339,5 +339,13 @@ Namespace Model.Setting
         OrganizationSort_Created = 10375
         ' The workflow version a user works with (setting UserVariable_WorkflowVersion); New is 2.0.
         UserVariable_WorkflowVersion_New = 10376
+        ' Further members the client's import dialogs use (003), numbered after the last value.
+        ForceUnchecked = 10377
+        ForceArchiveSeparatelyNotPossible = 10378
+        NormalBehaviour = 10379
+        EMailAttachmentIsNoDocumentType = 10380
+        ArchiveTypeNotSet = 10381
+        AutoVersionYesUseVersionHistory = 10382
+        ResizeImageAutomaticWithoutGartaNiaSetting = 10383
     End Enum
 End Namespace
