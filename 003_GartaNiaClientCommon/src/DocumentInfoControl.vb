@@ -212,13 +212,15 @@ Public Class DocumentInfoControl
 
     Public ReadOnly Property ShowDocumentStatus As Boolean
         Get
-            Return Settings.AllSettings(RecordActions_DisplayStatus).Value.Value(OnOff) = DropDownValue.On
+            Dim value As SettingDropDownItemNew = CType(Settings.AllSettings(SettingEnum.ShowDocumentStatusOnDialogs).Value, DropDownValueNew).Value(TypeSetting.UserSetting)
+            Return value = SettingDropDownItemNew.Checked OrElse value = SettingDropDownItemNew.ForceChecked
         End Get
     End Property
 
     Public ReadOnly Property ShowDocumentDirection As Boolean
         Get
-            Return Settings.AllSettings(RecordActions_DisplayActionType).Value.Value(OnOff) = DropDownValue.On
+            Dim value As SettingDropDownItemNew = CType(Settings.AllSettings(SettingEnum.EnableDocumentDirections).Value, DropDownValueNew).Value(TypeSetting.UserSetting)
+            Return value = SettingDropDownItemNew.Checked OrElse value = SettingDropDownItemNew.ForceChecked
         End Get
     End Property
 

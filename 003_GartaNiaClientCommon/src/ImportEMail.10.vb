@@ -244,7 +244,7 @@ Partial Public Class ImportEMail
     End Function
 
     Private Function ShowComposePdfButton() As Boolean
-        If Not License.HasModule(LicenseType.ComposePDF) Then Return False
+        If Not Fundamentals.Model.Permission.[Function].HasLicense(LicenseType.ComposePDF) Then Return False
         Return True
     End Function
 

@@ -259,7 +259,7 @@ Partial Public Class ImportEMail
                 ' non-numeric setting, every later read returns 0 without trying again.
                 _DefaultDocumentTypeId = 0
                 Dim documentTypeId As Integer = CInt(Settings.AllSettings(SettingEnum.DefaultEMailDocumentType).Value.ValueString(TypeSetting.AdminSetting, False))
-                If DocumentTypes.Any(Function(o) o.Id = documentTypeId) Then
+                If DocumentTypes.Any(Function(o) o.DocumentTypeId = documentTypeId) Then
                     _DefaultDocumentTypeId = documentTypeId
                 End If
             End If
@@ -274,7 +274,7 @@ Partial Public Class ImportEMail
                 ' leaves 0 cached for the rest of the form's life.
                 _DefaultAttachmentDocumentTypeId = 0
                 Dim documentTypeId As Integer = CInt(Settings.AllSettings(SettingEnum.DefaultEMailAttachmentDocumentType).Value.ValueString(TypeSetting.AdminSetting, False))
-                If DocumentTypes.Any(Function(o) o.Id = documentTypeId) Then
+                If DocumentTypes.Any(Function(o) o.DocumentTypeId = documentTypeId) Then
                     _DefaultAttachmentDocumentTypeId = documentTypeId
                 End If
             End If
@@ -289,7 +289,7 @@ Partial Public Class ImportEMail
                 ' leaves 0 cached for the rest of the form's life.
                 _DefaultDailyMailAttachmentDocumentTypeId = 0
                 Dim documentTypeId As Integer = CInt(Settings.AllSettings(SettingEnum.DefaultDailyMailAttachmentDocumentType).Value.ValueString(TypeSetting.AdminSetting, False))
-                If DocumentTypes.Any(Function(o) o.Id = documentTypeId) Then
+                If DocumentTypes.Any(Function(o) o.DocumentTypeId = documentTypeId) Then
                     _DefaultDailyMailAttachmentDocumentTypeId = documentTypeId
                 End If
             End If

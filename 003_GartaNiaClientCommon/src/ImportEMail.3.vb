@@ -247,7 +247,7 @@ Partial Public Class ImportEMail
 
         ' With the setting forced off, the direction controls and the lock checkbox are hidden,
         ' but the combobox is still filled below.
-        If CInt(CType(Fundamentals.Model.Settings.AllSettings(eSetting.EnableDocumentDirections).Value, Fundamentals.Model.Setting.DropDownValueNew).Value) = eConfidentialSetting.ForceUnchecked Then
+        If CInt(CType(Fundamentals.Model.Settings.AllSettings(eSetting.EnableDocumentDirections).Value, Fundamentals.Model.Setting.DropDownValueNew).Value(Fundamentals.Model.Setting.TypeSetting.UserSetting)) = eConfidentialSetting.ForceUnchecked Then
             DocumentDirectionComboBoxEx.Visible = False
             DocumentDirectionLabelX.Visible = False
             LockCheckBox.Visible = False
@@ -405,7 +405,7 @@ Partial Public Class ImportEMail
                             Return False
                         End If
                         ' Either ModifyDocument or ImportEmail is enough; only lacking both fails.
-                        If Not locPermission.HasPermission(eFunction.Document_EditProperties) AndAlso Not locPermission.HasPermission(eFunction.MailList_ImportDocuments) Then
+                        If Not locPermission.HasPermission(eFunction.Document_EditProperties) AndAlso Not locPermission.HasPermission(eFunction.Document_Create) Then
                             msgError = Label.GetLabel("@General_NoPermissionInLocationX", tocheck.Name)
                             Return False
                         End If

@@ -357,7 +357,7 @@ Partial Public Class ImportEMail
     Private Function IsAnyMediaAttached() As Boolean
         If AllAttachmentList IsNot Nothing AndAlso AllAttachmentList.Count > 0 Then
             For Each item In AllAttachmentList
-                If item.Attachment.GetFullFileName.IsDocumentMedia Then
+                If Global.Gartania.StringHelperFunctions.ExtensionHelper.IsDocumentMedia(item.Attachment.GetFullFileName) Then
                     Return True
                 End If
             Next
@@ -507,7 +507,7 @@ Partial Public Class ImportEMail
 
     Private Sub CheckResizeImages(ByVal attachmentList As GartaNiaObjectList(Of OutlookDocumentAttachmentClass))
         For Each item In attachmentList
-            If item.Attachment.GetFullFileName.IsDocumentImage() Then
+            If Global.Gartania.StringHelperFunctions.ExtensionHelper.IsDocumentImage(item.Attachment.GetFullFileName) Then
                 ImagesPresentInAttachment = True
                 Exit For
             End If

@@ -385,7 +385,7 @@ Partial Public Class ImportEMail
             Dim oCurrentUser As Fundamentals.Model.Users.User = DirectCast(MyApplication.Provider, ModelProvider).CurrentUser
             If Not System.IO.Directory.Exists(oCurrentUser.RealHomeDirectory) Then
                 System.IO.Directory.CreateDirectory(oCurrentUser.RealHomeDirectory)
-                System.IO.Directory.CreateDirectory(oCurrentUser.HomeDirectoryReadOnly)
+                System.IO.Directory.CreateDirectory(Global.GartaNia.Fundamentals.Functions.IO.Path.GartaNiaReadOnly(oCurrentUser))
                 Dim objFsar As New Security.AccessControl.FileSystemAccessRule(DirectCast(MyApplication.Provider, ModelProvider).CurrentUser.Domain & "\" & DirectCast(MyApplication.Provider, ModelProvider).CurrentUser.Account,
                                                                            Security.AccessControl.FileSystemRights.FullControl,
                                                                            Security.AccessControl.InheritanceFlags.ContainerInherit Or Security.AccessControl.InheritanceFlags.ObjectInherit,

@@ -1067,7 +1067,7 @@ Public Class ImportOfficeDocument
                 fileFolderEditField.IsReadOnly = Not CommonFunctions.FileFolderPermission(folderToEdit.Id).HasPermission(Fundamentals.Enums.Function.Document_Create)
                 Dim fullKey As String = "FileFolder_" + Guid.NewGuid().ToString
                 If CommonFunctions.OpenGartaniaObjectDocument(fullKey, fileFolderEditField, GetLabel("@FileFolder")) = System.Windows.Forms.DialogResult.OK Then
-                    Dim treeNode As Nodes.FileFolder = fileFolderEditField.FileFolder.CreateNode()
+                    Dim treeNode As Nodes.FileFolder = CType(fileFolderEditField.FileFolder.ToNodeBase(), Nodes.FileFolder)
                     Me.FileLocationTreeView.UpdateNode(Me.FileLocationTreeView.SelectedNode, treeNode)
                 End If
             End Using
@@ -1208,7 +1208,7 @@ Public Class ImportOfficeDocument
 
 
                 'Copy the file
-                Dim homeDirectoryReadOnly As String = CType(MyApplication.Provider, Fundamentals.Model.Provider).CurrentUser.HomeDirectoryReadOnly
+                Dim homeDirectoryReadOnly As String = Global.GartaNia.Fundamentals.Functions.IO.Path.GartaNiaReadOnly(CType(MyApplication.Provider, Fundamentals.Model.Provider).CurrentUser)
                 ' The GUID prefix (36 characters plus "_") keeps names unique in the home
                 ' directory. File.Copy below does not overwrite, so two imports of
                 ' "Offer.docx" would otherwise collide.
@@ -1321,7 +1321,7 @@ Public Class ImportOfficeDocument
             uPref.UserId = MyBase.Provider.UserId
             uPref.Save()
         Catch ex As Exception
-            Fundamentals.Model.Log.LogException.LogFromWordAddIn(MyBase.Provider, ex.ToString)
+            Fundamentals.Model.Log.LogException.LogFromWordAddIn(MyBase.Provider, ex.ToString, True)
         End Try
     End Sub
 
@@ -1382,7 +1382,7 @@ Public Class ImportOfficeDocument
             ' Properties edited and saved inside the info control overwrite the ones just
             ' filled.
             If DocumentInfoControl.PropertiesOfDocumentWasEditedAndSaved AndAlso DocumentInfoControl.Document IsNot Nothing AndAlso Me.Document IsNot Nothing Then
-                DocumentHelper.CopyDocumentProperties(DocumentInfoControl.Document, Me.Document)
+                DocumentHelper.CopyDocumentProperties(DocumentInfoControl.Document, Me.Document, Nothing, False, True, True, False)
             End If
 
             ' Only "save and continue editing" turns KeepEditing on. "Save and exit" leaves
@@ -1529,7 +1529,7 @@ Public Class ImportOfficeDocument
 
             If Not System.IO.Directory.Exists(currentUser.RealHomeDirectory) Then
                 System.IO.Directory.CreateDirectory(currentUser.RealHomeDirectory)
-                System.IO.Directory.CreateDirectory(currentUser.HomeDirectoryReadOnly)
+                System.IO.Directory.CreateDirectory(Global.GartaNia.Fundamentals.Functions.IO.Path.GartaNiaReadOnly(currentUser))
 
                 Dim rule As FileSystemAccessRule = New FileSystemAccessRule(CType(MyApplication.Provider, Fundamentals.Model.Provider).CurrentUser.Domain + "\" + CType(MyApplication.Provider, Fundamentals.Model.Provider).CurrentUser.Account, FileSystemRights.FullControl, InheritanceFlags.ContainerInherit Or InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow)
 
@@ -1678,7 +1678,7 @@ Public Class ImportOfficeDocument
             End If
 
         Catch ex As Exception
-            Fundamentals.Model.Log.LogException.LogFromWordAddIn(MyApplication.Provider, ex.ToString)
+            Fundamentals.Model.Log.LogException.LogFromWordAddIn(MyApplication.Provider, ex.ToString, True)
         End Try
     End Sub
 

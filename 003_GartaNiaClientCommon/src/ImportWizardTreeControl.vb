@@ -150,8 +150,8 @@ Public Class ImportWizardTreeControl
                 ContactControlContainerItem.Control = ContactSearchUserControl
                 TitleNumberSearchUserControl.Focus()
 
-                FileLocationTreeView.AllowMultySelectByCTRLClick = Gartania.Fundamentals.Model.Setting.Values.GetSettingOfficeIntegration_OutlookArchiveSelectItemsByCTRL() = Fundamentals.Enums.ResultYesNo.Yes
-                FileLocationTreeView.AutoSelectLastUsedFolder = (Fundamentals.Model.Setting.Values.OfficeIntegration_OutlookArchiveSelectLastUsedFolder() = Fundamentals.Enums.ResultYesNo.Yes)
+                FileLocationTreeView.AllowMultySelectByCTRLClick = Gartania.Fundamentals.Model.Setting.Values.GetSettingOfficeIntegration_OutlookArchiveSelectItemsByCTRL() = Fundamentals.Model.Setting.SettingDropDownItemNew.Yes
+                FileLocationTreeView.AutoSelectLastUsedFolder = (Fundamentals.Model.Setting.Values.OfficeIntegration_OutlookArchiveSelectLastUsedFolder() = Fundamentals.Model.Setting.SettingDropDownItemNew.Yes)
 
                 TitleNumberSearchUserControl.SetSearchButtonSubitemsType(SearchUserControl.SearchSubItemsType.CaseTitleNumber)
                 ContactSearchUserControl.SetSearchButtonSubitemsType(SearchUserControl.SearchSubItemsType.Account)
@@ -921,7 +921,7 @@ Public Class ImportWizardTreeControl
         ExpandRedNodeRecurcive(node, nodeToBeSelected)
         If nodeToBeSelected IsNot Nothing Then
             If CanSelectNode(nodeToBeSelected) Then
-                If Fundamentals.Model.Setting.Values.OfficeIntegration_OutlookArchiveSelectLastUsedFolder = GartaNia.Fundamentals.Enums.ResultYesNo.Yes Then
+                If Fundamentals.Model.Setting.Values.OfficeIntegration_OutlookArchiveSelectLastUsedFolder = GartaNia.Fundamentals.Model.Setting.SettingDropDownItemNew.Yes Then
                     FileLocationTreeView.SelectedNode = nodeToBeSelected
                 End If
             End If

@@ -412,7 +412,7 @@ Public MustInherit Class OutlookDocument
             document.DocumentTypeId = Location.DocumentTypeId
         End If
 
-        document.Type = DocumentType.DocumentTypeLayout
+        document.Type = Fundamentals.Enums.DocumentType.UploadedDocument
         document.EntryId = email.EntryID
         document.CheckOutToId = 0
         document.Responsible = MyApplication.Provider.UserId

@@ -198,7 +198,7 @@ Public Class OutlookDocumentAttachmentClass
                 Extension = "." & Extension
             End If
 
-            Return Images.GetBitmap(Document.GetImage(Extension, DocumentType.Undefined), Extension, Nothing)
+            Return Images.GetBitmap(Document.GetImage(Extension, Fundamentals.Enums.DocumentType.Unknown), Extension, Nothing)
         End Get
     End Property
 

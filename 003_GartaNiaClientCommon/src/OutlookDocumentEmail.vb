@@ -1251,8 +1251,8 @@ Public Class OutlookDocumentEmail
                 Track("SaveComposePdfDocument. ServerException: " & ex.ToString())
                 Fundamentals.Model.Log.LogException.LogFromOutlook(MyApplication.Provider, ex.ToString(), False)
 
-                If ex.ServerException.ExceptionType = "ParentIsMissingException" Then
-                    errorMessage = Label.GetLabel("@General_UnableCreateDocument") & vbNewLine & ex.ServerException.Message
+                If ex.cpn.ExceptionType = "ParentIsMissingException" Then
+                    errorMessage = Label.GetLabel("@General_UnableCreateDocument") & vbNewLine & ex.cpn.Message
                 Else
                     errorMessage = ex.ToString()
                 End If
@@ -1668,7 +1668,7 @@ Public Class OutlookDocumentEmail
 
                     ' Notes are cloned before the upload replaces document, then re-pointed to the
                     ' new id.
-                    Dim notes = DirectCast(document.Notes.Clone(), Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.Note))
+                    Dim notes = New Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.Note)(document.Notes)
                     document = Fundamentals.Model.Document.CreateDocumentFromUploadedInOutlookFile(MyApplication.Provider, document, emailAttachment.Attachment.FileLocation, String.Empty, Globalization.CultureInfo.CurrentCulture.Name, isStartWFOnDocumentCreatedFromOutlook, resizeImage, resultAskAboutCopyParts)
 
                     If Not notes Is Nothing AndAlso notes.Count > 0 Then
@@ -1733,7 +1733,7 @@ Public Class OutlookDocumentEmail
 
             Try
                 Track("SaveDocument2. CreateDocumentFromUploadedInOutlookFile")
-                Dim notes As Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.Note) = DirectCast(document.Notes.Clone(), Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.Note))
+                Dim notes As Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.Note) = New Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.Note)(document.Notes)
 
                 document = Fundamentals.Model.Document.CreateDocumentFromUploadedInOutlookFile(MyApplication.Provider, document, documentFileLocation, String.Empty, Globalization.CultureInfo.CurrentCulture.Name, True, resizeImage, resultAskAboutCopyParts)
 
@@ -1771,8 +1771,8 @@ Public Class OutlookDocumentEmail
                 Track("SaveDocument2. ServerException: " & ex.ToString())
                 Fundamentals.Model.Log.LogException.LogFromOutlook(MyApplication.Provider, ex.ToString(), False)
 
-                If ex.ServerException.ExceptionType = "ParentIsMissingException" Then
-                    errorMessage = Label.GetLabel("@General_UnableCreateDocument") & vbNewLine & ex.ServerException.Message
+                If ex.cpn.ExceptionType = "ParentIsMissingException" Then
+                    errorMessage = Label.GetLabel("@General_UnableCreateDocument") & vbNewLine & ex.cpn.Message
                 Else
                     errorMessage = ex.ToString()
                 End If

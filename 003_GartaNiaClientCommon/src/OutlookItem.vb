@@ -207,10 +207,10 @@ Public Class OutlookLocation
 
         ' A new list is built, so the copy does not hold the source's list object.
         Dim NewDailyMailListParts As New GartaNiaObjectList(Of Fundamentals.Model.MailList.DocumentMailListPart)
-        For Each DailyMailListPart In sourceDocument.DailyMailParts(False)
+        For Each DailyMailListPart In sourceDocument.DailyMailParts
             NewDailyMailListParts.Add(DailyMailListPart.Clone)
         Next
-        newDoc.DailyMailParts(False) = NewDailyMailListParts
+        newDoc.DailyMailParts = NewDailyMailListParts
 
 
         ' Conversation items are copied only when the source has them; otherwise the new document

@@ -176,12 +176,12 @@ Namespace Archiving
             Get
                 Dim res As Bitmap = Nothing
                 If Me.DocumentEmail IsNot Nothing AndAlso Me.DocumentEmail.LatestVersion IsNot Nothing Then
-                    res = DocumentImages.GetBitmapForDocument(New DocumentImageParams With {.ImageEnum = Me.DocumentEmail.LatestVersion.Image, .Extension = Me.DocumentEmail.Extension.ToLower, .ImageResolution = ImageResolution.IR_16x16 _
+                    res = DocumentImages.GetBitmapForDocument(New DocumentImageParams With {.ImageEnum = Me.DocumentEmail(False).Image, .Extension = Me.DocumentEmail.Extension.ToLower, .ImageResolution = ImageResolution.IR_16x16 _
                                                                                                        , .IsShortcut = Me.IsShortcut _
-                                                                                                       , .IsLocked = Me.DocumentEmail.LatestVersion.Locked _
-                                                                                                       , .IsConfidential = Me.DocumentEmail.LatestVersion.ShowDocumentAsConfidential _
+                                                                                                       , .IsLocked = Me.DocumentEmail(False).Locked _
+                                                                                                       , .IsConfidential = Me.DocumentEmail(False).ShowDocumentAsConfidential _
                                                                                                        , .CertifiedBySigning = Me.DocumentEmail.LatestVersion.CertifiedBySigning _
-                                                                                                       , .ConvertToBlackAndWhite = Me.DocumentEmail.LatestVersion.ShowIconInGreyTone}, Me.DocumentEmail.LatestVersion)
+                                                                                                       , .ConvertToBlackAndWhite = Me.DocumentEmail(False).ShowIconInGreyTone}, Me.DocumentEmail.LatestVersion)
                 End If
                 ' A composed PDF icon replaces any icon set above, so the composed PDF wins when
                 ' both sources are present.
@@ -198,7 +198,7 @@ Namespace Archiving
                 ' The attachment overlay is added after the empty fallback, so an email with
                 ' attachments always shows the overlay. This is skipped when LatestVersion is
                 ' Nothing or the item is a composed PDF.
-                If Me.DocumentEmail IsNot Nothing AndAlso Me.DocumentEmail.LatestVersion IsNot Nothing AndAlso Me.DocumentEmail.LatestVersion.HasAttachment = True Then
+                If Me.DocumentEmail IsNot Nothing AndAlso Me.DocumentEmail.LatestVersion IsNot Nothing AndAlso Me.DocumentEmail(False).HasAttachment = True Then
                     res = Fundamentals.Model.Icon.Icon.CombineTwoImages(res, My.Resources.Element_Attach_16x16, False)
                 End If
                 Return res
@@ -209,12 +209,12 @@ Namespace Archiving
             Get
                 Dim res As Bitmap = Nothing
                 If Me.DocumentEmail IsNot Nothing AndAlso Me.DocumentEmail.LatestVersion IsNot Nothing Then
-                    res = DocumentImages.GetBitmapForDocument(New DocumentImageParams With {.ImageEnum = Me.DocumentEmail.LatestVersion.Image, .Extension = Me.DocumentEmail.Extension.ToLower, .ImageResolution = ImageResolution.IR_24x24 _
+                    res = DocumentImages.GetBitmapForDocument(New DocumentImageParams With {.ImageEnum = Me.DocumentEmail(False).Image, .Extension = Me.DocumentEmail.Extension.ToLower, .ImageResolution = ImageResolution.IR_24x24 _
                                                                                                        , .IsShortcut = Me.IsShortcut _
-                                                                                                       , .IsLocked = Me.DocumentEmail.LatestVersion.Locked _
-                                                                                                       , .IsConfidential = Me.DocumentEmail.LatestVersion.ShowDocumentAsConfidential _
+                                                                                                       , .IsLocked = Me.DocumentEmail(False).Locked _
+                                                                                                       , .IsConfidential = Me.DocumentEmail(False).ShowDocumentAsConfidential _
                                                                                                        , .CertifiedBySigning = Me.DocumentEmail.LatestVersion.CertifiedBySigning _
-                                                                                                       , .ConvertToBlackAndWhite = Me.DocumentEmail.LatestVersion.ShowIconInGreyTone}, Me.DocumentEmail.LatestVersion)
+                                                                                                       , .ConvertToBlackAndWhite = Me.DocumentEmail(False).ShowIconInGreyTone}, Me.DocumentEmail.LatestVersion)
                 End If
                 If Me.ComposePdfOutputItem IsNot Nothing Then
                     If Me.IsShortcut = False Then
@@ -226,7 +226,7 @@ Namespace Archiving
                 If res Is Nothing Then
                     res = Images.GetBitmap(Fundamentals.Enums.Images.Empty, ImageResolution.IR_16x16)
                 End If
-                If Me.DocumentEmail IsNot Nothing AndAlso Me.DocumentEmail.LatestVersion IsNot Nothing AndAlso Me.DocumentEmail.LatestVersion.HasAttachment = True Then
+                If Me.DocumentEmail IsNot Nothing AndAlso Me.DocumentEmail.LatestVersion IsNot Nothing AndAlso Me.DocumentEmail(False).HasAttachment = True Then
                     res = Fundamentals.Model.Icon.Icon.CombineTwoImages(res, My.Resources.Element_Attach_16x16, False)
                 End If
                 Return res

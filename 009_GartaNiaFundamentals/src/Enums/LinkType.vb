@@ -7,5 +7,7 @@ Public Enum LinkType
 	DocumentPath
 	URL
 	Email
+	' Further member that callers use (003: a document that is no link), after the last value.
+	None
 End Enum
 End Namespace

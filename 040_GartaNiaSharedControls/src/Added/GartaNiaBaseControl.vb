@@ -9,6 +9,13 @@ Namespace Global.GartaNia.Client.UserInterface.BaseClasses
         Protected Function MsgBox(prompt As String, Optional buttons As MsgBoxStyle = MsgBoxStyle.OkOnly, Optional title As String = Nothing) As MsgBoxResult
             Return Global.GartaNia.Client.Common.MyApplication.MsgBox(prompt, buttons, title, Global.GartaNia.Client.ControlsHelper.GetParentForm(Me), "")
         End Function
+
+        ''' <summary>The client's standard font (Segoe UI 9 pt) for labels the controls set in code.</summary>
+        Protected ReadOnly Property SegoeFont As System.Drawing.Font
+            Get
+                Return New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point)
+            End Get
+        End Property
     End Class
 End Namespace
 
@@ -36,11 +43,5 @@ Namespace Global.GartaNia.Client
             Return Nothing
         End Function
 
-        ''' <summary>The client's standard font (Segoe UI 9 pt) for labels the controls set in code.</summary>
-        Protected ReadOnly Property SegoeFont As System.Drawing.Font
-            Get
-                Return New System.Drawing.Font("Segoe UI", 9.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point)
-            End Get
-        End Property
     End Class
 End Namespace

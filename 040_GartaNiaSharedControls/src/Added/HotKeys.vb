@@ -44,5 +44,41 @@ Namespace Global.GartaNia.Client.UserInterface.Forms
                 item.Tooltip = text
             End If
         End Sub
+        ''' <summary>As SetShortCut for a bar item, for a button control.</summary>
+        Public Shared Sub SetShortCut(item As DevComponents.DotNetBar.ButtonX, action As Fundamentals.Model.HotKeys.HotKey.HotKeyAction)
+            If item Is Nothing Then
+                Return
+            End If
+            item.Shortcuts.Clear()
+            Dim keys As System.Windows.Forms.Keys = Fundamentals.Model.HotKeys.HotKey.GetShortCut(action)
+            If keys <> System.Windows.Forms.Keys.None Then
+                item.Shortcuts.Add(CType(keys, DevComponents.DotNetBar.eShortcut))
+            End If
+        End Sub
+
+        ''' <summary>Puts the action's shortcut on a menu item (when the menu takes it as a shortcut).</summary>
+        Public Shared Sub SetShortCut(item As System.Windows.Forms.ToolStripMenuItem, action As Fundamentals.Model.HotKeys.HotKey.HotKeyAction)
+            If item Is Nothing Then
+                Return
+            End If
+            Dim keys As System.Windows.Forms.Keys = Fundamentals.Model.HotKeys.HotKey.GetShortCut(action)
+            If keys = System.Windows.Forms.Keys.None OrElse System.Windows.Forms.ToolStripManager.IsValidShortcut(keys) Then
+                item.ShortcutKeys = keys
+            End If
+        End Sub
+
+        ''' <summary>As RewriteToolTipByActionWithoutSetShortcut for a bar item, for a button control.</summary>
+        Public Shared Sub RewriteToolTipByActionWithoutSetShortcut(item As DevComponents.DotNetBar.ButtonX, action As Fundamentals.Model.HotKeys.HotKey.HotKeyAction)
+            If item Is Nothing Then
+                Return
+            End If
+            Dim keys As System.Windows.Forms.Keys = Fundamentals.Model.HotKeys.HotKey.GetShortCut(action)
+            Dim text As String = If(String.IsNullOrEmpty(item.Text), item.Tooltip, item.Text)
+            If keys <> System.Windows.Forms.Keys.None Then
+                item.Tooltip = String.Format("{0} ({1})", text, New System.Windows.Forms.KeysConverter().ConvertToString(keys))
+            Else
+                item.Tooltip = text
+            End If
+        End Sub
     End Class
 End Namespace

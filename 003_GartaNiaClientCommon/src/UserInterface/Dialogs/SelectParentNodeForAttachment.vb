@@ -547,7 +547,7 @@ Partial Class SelectParentNodeForAttachment
         Dim newObjectList As New Fundamentals.Model.GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Nodes.NodeBase)
 
         ' The number of MRU entries comes from the MRUonOUFilePage setting.
-        Dim MRUOnPage As Integer = GartaNia.Fundamentals.Model.Setting.Values.GetMRUOnPage(DirectCast(GartaNia.Fundamentals.Model.Settings.AllSettings(GartaNia.Fundamentals.Model.Setting.SettingEnum.MRUonOUFilePage).Value, Fundamentals.Model.Setting.DropDownValueNew).Value)
+        Dim MRUOnPage As Integer = GartaNia.Fundamentals.Model.Setting.Values.GetMRUOnPage(DirectCast(GartaNia.Fundamentals.Model.Settings.AllSettings(GartaNia.Fundamentals.Model.Setting.SettingEnum.MRUonOUFilePage).Value, Fundamentals.Model.Setting.DropDownValueNew).Value(Fundamentals.Model.Setting.TypeSetting.UserSetting))
 
         ' All root-level data is loaded in one call. The lists below are filtered from it instead
         ' of queried again.

@@ -137,6 +137,8 @@ Namespace Model.Email
         Enum ImportType
             MSGFile
             PlainText
+            ' Further member that callers use (003: a PDF composed from an e-mail), after the last value.
+            ImportPdfDocument
         End Enum
 
         Private _EmailImportType As ImportType

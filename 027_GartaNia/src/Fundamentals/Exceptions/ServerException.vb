@@ -5,7 +5,7 @@ Namespace Fundamentals.Exceptions
     ''' Pairs an exception with a ServerExceptionType so callers can branch on the type instead of
     ''' the message text.
     ''' </summary>
-    Public Class ServerException
+    Partial Public Class ServerException
         Inherits System.Exception
 
 
