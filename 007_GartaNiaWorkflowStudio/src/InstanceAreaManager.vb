@@ -159,7 +159,7 @@ Public Class InstanceAreaManager
 
     Try
 
-      Client.ContextMenuBuilder.StartProgress()
+      Client.App.RunningProcess.GetProgress().StartProgress()
 
       ' If LoadAll throws, the list is left empty. The Finally block still ends the progress
       ' display.
@@ -181,7 +181,7 @@ Public Class InstanceAreaManager
       InstanceFilterControl.UpdateWarning(InstanceSearchResultItemList.Count = ItemsMaxCount)
 
     Finally
-      Client.ContextMenuBuilder.EndProgress()
+      Client.App.RunningProcess.HideProgress()
     End Try
   End Sub
 
@@ -251,7 +251,7 @@ Public Class InstanceAreaManager
       End If
 
       With InstanceDataGridViewX.SelectedItem.WorkflowInstanceNode
-        Dim dno As Xml.XmlDocument = EmailHelperFunctions.DnoLink.CreateDno(.TableId, .RecordNumber, TypeDNOShortcutAction.None, .RecordId, False, 0, Fundamentals.Model.Email.DNODetails.SelectedTabFieldType.General)
+        Dim dno As Xml.XmlDocument = EmailHelperFunctions.DnoLink.CreateDno(.TableId, .RecordNumber, TypeDNOShortcutAction.NotDefined, .RecordId, False, 0, Fundamentals.Model.Email.DNODetails.SelectedTabFieldType.CurrentTab)
         ' Fixed file name in the temp folder. Each call overwrites the previous link file.
         Dim path As String = IO.Path.Combine(GartaNiaEnvironments.GetInstance.GetGartaNiaInstanceDataPath(GartaNiaDataFolder.Temp), "locate.dno")
         dno.Save(path)

@@ -5,7 +5,7 @@
 ''' "&amp;NO_ALIAS_" loses the mark. Without a label set the alias itself is returned. Written from
 ''' its callers in every part.
 ''' </summary>
-Public Class Label
+Partial Public Class Label
 
     Private Const ALIAS_START As String = "@"
     Private Const NO_ALIAS_START As String = "&NO_ALIAS_"

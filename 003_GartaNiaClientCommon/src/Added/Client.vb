@@ -7,7 +7,7 @@ Namespace Global.GartaNia.Client
     ''' The client's labels: the model's label set (GartaNia.Fundamentals.Label) under the name the
     ''' client code calls it by.
     ''' </summary>
-    Public Class Label
+    Partial Public Class Label
         Inherits Global.GartaNia.Fundamentals.Label
 
         ' Declared here too so that a file importing this class reaches them unqualified.

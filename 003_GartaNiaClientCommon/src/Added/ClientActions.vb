@@ -201,7 +201,7 @@ Namespace Global.GartaNia.Client
         ''' Shows an error: its message, the matching system picture, and its details (the full
         ''' exception text) below.
         ''' </summary>
-        Public Class ExceptionMessage
+        Partial Public Class ExceptionMessage
             Inherits System.Windows.Forms.Form
 
             Public Sub New(ex As Exception, Optional dialogImage As ExceptionMessageDialogImage = ExceptionMessageDialogImage.Error)

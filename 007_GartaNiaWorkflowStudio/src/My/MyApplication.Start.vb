@@ -16,7 +16,8 @@ Namespace My
         Private Sub CheckLicense()
             Try
                 Dim licenseKeySetting As GartaNia.Fundamentals.Model.Setting.Value = GartaNia.Fundamentals.Model.Setting.Value.GetValueNew(Provider, GartaNia.Fundamentals.Model.Setting.SettingEnum.Setting45_LicenseKey)
-                LicenseKey = DirectCast(licenseKeySetting, GartaNia.Fundamentals.Model.Setting.StringValue).ValueString(GartaNia.Fundamentals.Model.Setting.TypeSetting.AdminSetting)
+                Dim licenseKeyValue = TryCast(licenseKeySetting, GartaNia.Fundamentals.Model.Setting.StringValue)
+                LicenseKey = If(licenseKeyValue Is Nothing, String.Empty, licenseKeyValue.ValueString(GartaNia.Fundamentals.Model.Setting.TypeSetting.AdminSetting))
 
                 Dim errMsg As String = String.Empty
                 If String.IsNullOrEmpty(LicenseKey) Then

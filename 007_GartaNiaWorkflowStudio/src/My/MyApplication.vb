@@ -166,11 +166,11 @@ Namespace My
 
             If Not String.IsNullOrEmpty(CustomWebServerUrlFromSettings.Trim()) Then
 
-                GartaNia.ApplicationContext.CreateWebServerApplicationContext(String.Empty, GartaNia.Client.Common.MyApplication.GetCurrentCustomWebServer())
+                GartaNia.ApplicationContext.CreateWebServerApplicationContext(String.Empty, GetCurrentCustomWebServer())
 
                 If (CheckLoginMode() = True) Then
-                    [Shared].CustomWebServerUrl = GartaNia.Client.Common.MyApplication.GetCurrentCustomWebServer()
-                    GartaNiaEnvironments.GetInstance().ServerUri = GartaNia.Client.Common.MyApplication.GetCurrentCustomWebServer()
+                    [Shared].CustomWebServerUrl = GetCurrentCustomWebServer()
+                    GartaNiaEnvironments.GetInstance().ServerUri = GetCurrentCustomWebServer()
                     [Shared].CustomServiceBinding = CreateCustomBindingFromXml()
                     [Shared].CustomServiceEndpointAddress = CreateCustomEndpointAddressFromXml()
                 Else
@@ -226,7 +226,7 @@ Namespace My
             LoadLabels()
             CheckIcons()
 
-            If Not GeneralPermission.HasPermission(GartaNia.Fundamentals.Enums.Function.General_ManageWorkFlow) Then
+            If Not GartaNia.Client.CommonFunctions.GeneralPermission.HasPermission(GartaNia.Fundamentals.Enums.Function.General_ManageWorkFlow) Then
                 MessageBox.Show(GartaNia.Fundamentals.Label.GetLabel("@General_NoPermissionsToWorkWithWorkflow", Provider),
                                                 GartaNia.Fundamentals.Label.GetLabel("@Workflow_GartaniaWorkflowStudio", Provider),
                                                 MessageBoxButtons.OK)
@@ -247,7 +247,7 @@ Namespace My
 
         Public ReadOnly Property OfflinePath As String
             Get
-                Return FileAction.OfflineFolderPath
+                Return GartaNia.Fundamentals.Model.Providers.Offline.OfflineStorage.OfflineRootPath
             End Get
         End Property
 
@@ -411,7 +411,7 @@ Namespace My
 
             _Session = GartaNia.Fundamentals.Model.Session.WebServiceSession.Create
 
-            GartaNia.ApplicationContext.CreateWebServerApplicationContext(String.Empty, GartaNia.Client.Common.MyApplication.GetCurrentCustomWebServer())
+            GartaNia.ApplicationContext.CreateWebServerApplicationContext(String.Empty, GetCurrentCustomWebServer())
             Provider = Providers.WebService.Provider.Create(_Session, user, userName, password)
             GartaNia.Client.WebService.WSRequest.Provider = _Provider
 
@@ -892,7 +892,7 @@ Namespace My
 
             Dim exceptionForm = New ExceptionMessage(description, exceptionText)
 
-            If GeneralPermission.HasPermission(GartaNia.Fundamentals.Enums.Function.General_ViewActiveUsers) Then
+            If GartaNia.Client.CommonFunctions.GeneralPermission.HasPermission(GartaNia.Fundamentals.Enums.Function.General_ViewActiveUsers) Then
 
                 Dim button As DevComponents.DotNetBar.ButtonX = exceptionForm.AddButton(GartaNia.Fundamentals.Label.GetLabel("@General_ViewActiveUsersList", Provider))
                 AddHandler button.Click, AddressOf ShowActiveUsersButton_Click

@@ -9,7 +9,7 @@ Namespace WebServiceClient
     ''' Like the other ServiceClient subclasses, each call posts JSON to base/MethodName and reads
     ''' the reply from "d". Written from its callers in the web-service provider.
     ''' </summary>
-    Public Class GartaNiaServiceClient
+    Partial Public Class GartaNiaServiceClient
         Inherits ServiceClient
 
         Public Class ExecuteRequest

@@ -26,7 +26,15 @@ Namespace Global.GartaNia.Client.Forms.Permission
             End If
         End Sub
 
+        ''' <summary>As New(recordId, nodeType, caption, isWriteable); 007 and 008 pass -1 as fifth value (kept as RelatedId).</summary>
+        Public Sub New(recordId As Integer, nodeType As Fundamentals.Enums.NodeType, caption As String, isWriteable As Boolean, relatedId As Integer)
+            Me.New(recordId, nodeType, caption, isWriteable)
+            Me.RelatedId = relatedId
+        End Sub
+
         Public ReadOnly Property IsWriteable As Boolean
+
+        Public ReadOnly Property RelatedId As Integer
 
     End Class
 End Namespace

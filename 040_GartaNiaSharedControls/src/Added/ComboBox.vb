@@ -19,6 +19,8 @@ Namespace Global.GartaNia.Client.UI.Controls
         Public Property ParentComboBox As System.Windows.Forms.ComboBox
         Public Property ParentTabControlPanel As System.Windows.Forms.Control
         Public Property RestoreItemsOnSelectedIndexChanged As Boolean
+        ' Set by the form designer (007's filter control sets it False); kept for the designer's link.
+        Public Property SuppressWndProc As Boolean
 
         Protected Overrides ReadOnly Property CanRaiseEvents As Boolean
             Get

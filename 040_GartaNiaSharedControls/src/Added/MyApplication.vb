@@ -4,7 +4,7 @@ Namespace Global.GartaNia.Client.Common
     ''' MsgBoxCustom (held by My.Application of this library, which this class extends), message
     ''' boxes owned by a window and the application icon.
     ''' </summary>
-    Public Class MyApplication
+    Partial Public Class MyApplication
         Inherits Global.GartaNia.SharedControls.My.Application
 
         ''' <summary>

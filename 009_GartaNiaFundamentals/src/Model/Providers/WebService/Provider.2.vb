@@ -100,8 +100,8 @@ Namespace Model.Providers.WebService
             End Get
         End Property
 
-        Public WriteOnly Property ClientVersion() As Version
-            Set(ByVal value As Version)
+        Public WriteOnly Property ClientVersion() As System.Version
+            Set(ByVal value As System.Version)
                 ' Assigning a version arms a one-time client/server version check. A Nothing value
                 ' throws on ToString.
                 _ClientAppVersion = AppVersion.Create(value.ToString)
