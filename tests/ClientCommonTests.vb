@@ -12,4 +12,63 @@ Public Class ClientCommonTests
         Assert.Throws(Of IO.FileNotFoundException)(Function() New EmailArchivingReport(items).Generate(folder, Nothing, True))
     End Sub
 
+    <Fact>
+    Public Sub ImportReadsTheOutlookAttachmentsAndSavesThemToTheAddInFolder()
+        Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString())
+        IO.Directory.CreateDirectory(folder)
+        IO.File.WriteAllText(IO.Path.Combine(folder, "Notes.txt"), "Meeting at ten")
+        IO.File.WriteAllBytes(IO.Path.Combine(folder, "Offer.pdf"), New Byte(99) {})
+        Dim mail = CType(CreateObject("Outlook.Application").CreateItem(Microsoft.Office.Interop.Outlook.OlItemType.olMailItem), Microsoft.Office.Interop.Outlook.MailItem)
+        mail.Attachments.Add(IO.Path.Combine(folder, "Notes.txt"))
+        mail.Attachments.Add(IO.Path.Combine(folder, "Offer.pdf"))
+        Dim expected = {"text/plain", "application/pdf"}
+        For i = 1 To 2
+            Dim outlookAttachment = mail.Attachments(i)
+            Dim attachment As New GartaNia.Client.Common.ImportOutlookMessages.MailAttachment(Nothing, outlookAttachment) With {
+                .Name = IO.Path.GetFileNameWithoutExtension(outlookAttachment.FileName), .Extension = IO.Path.GetExtension(outlookAttachment.FileName)}
+            Assert.Equal(expected(i - 1), attachment.MIME)
+            Assert.Equal(GartaNia.Client.Common.ImportOutlookMessages.MailAttachment.OutlookAttachMethod.AttachByValue, attachment.AttachMethod)
+            Dim item As New GartaNia.Client.Common.ComposePdf.ComposePdfOutlookAttachmentItem(attachment)
+            item.EnsureSavedToHD()
+            Assert.True(item.IsSavedToHD, item.ErrorString)
+            Assert.Equal(attachment.Extension, IO.Path.GetExtension(item.PathToAttachmentInHD))
+            Assert.Equal(outlookAttachment.Size, CInt(New IO.FileInfo(item.PathToAttachmentInHD).Length))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ComposesTheTwoPdfAttachmentsOfAnOutlookMailIntoOnePdf()
+        Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString())
+        IO.Directory.CreateDirectory(folder)
+        Dim mail = CType(New Microsoft.Office.Interop.Outlook.Application().CreateItem(Microsoft.Office.Interop.Outlook.OlItemType.olMailItem), Microsoft.Office.Interop.Outlook.MailItem)
+        For Each pageCount In {1, 2}
+            Dim file = IO.Path.Combine(folder, "Part" & pageCount & ".pdf")
+            Using pdf As New PdfSharp.Pdf.PdfDocument()
+                For i = 1 To pageCount
+                    pdf.AddPage()
+                Next
+                pdf.Save(file)
+            End Using
+            mail.Attachments.Add(file)
+        Next
+        Dim compose As New GartaNia.Client.Common.ComposePdf.ComposePdfOutlookObject()
+        For i = 1 To 2
+            Dim outlookAttachment = mail.Attachments(i)
+            Dim attachment As New GartaNia.Client.Common.ImportOutlookMessages.MailAttachment(Nothing, outlookAttachment) With {
+                .Name = IO.Path.GetFileNameWithoutExtension(outlookAttachment.FileName), .Extension = IO.Path.GetExtension(outlookAttachment.FileName)}
+            compose.AttachmentItems.Add(New GartaNia.Client.Common.ComposePdf.ComposePdfOutlookAttachmentItem(attachment))
+        Next
+        Dim output = compose.CreateOutputItem("Both", compose.Id, False, Nothing)
+        For Each item In compose.AttachmentItems
+            For page = 0 To item.GetPageCount() - 1
+                output.Pages.Add(New GartaNia.Client.ComposePdf.ComposePdfOutputPage(item, page))
+            Next
+        Next
+        Dim target = IO.Path.Combine(folder, "Both.pdf")
+        output.GeneratePdf(target)
+        Using result = PdfSharp.Pdf.IO.PdfReader.Open(target, PdfSharp.Pdf.IO.PdfDocumentOpenMode.InformationOnly)
+            Assert.Equal(3, result.PageCount)
+        End Using
+    End Sub
+
 End Class
