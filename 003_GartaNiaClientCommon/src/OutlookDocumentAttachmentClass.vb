@@ -241,8 +241,11 @@ Public Class OutlookDocumentAttachmentClass
         Last
         ''' <summary>A composed PDF that becomes a new document in the read-only AppData folder; no choice of the grid.</summary>
         CreateNewDocumentInAppDataRO
-        ''' <summary>The attachment is left out of the import; no choice of the grid.</summary>
-        Ignore
+        ''' <summary>
+        ''' Another name of AttachToEmail (the import reads this name, the grid and the defaults set
+        ''' the other): the attachment is kept with the message, as a sub-document of its document.
+        ''' </summary>
+        Ignore = AttachToEmail
     End Enum
 
     Public Property ActionType As AttachmentActionType

@@ -574,7 +574,7 @@ Partial Public Class AddinModule
 
                     End If
                 Case SHOW_SIGNING
-                    If Not InteropInstance.CheckServerVersion Then
+                    If InteropInstance.CheckServerVersion Then
                         ShowPane(Me.SigningAdxRibbonButton)
                     End If
 

@@ -86,7 +86,7 @@ Partial Public Class AddinModule
             ' An id of 0 means there is no current document. The handler returns without a
             ' message.
             If documentId = 0 Then Return
-            InteropInstance.DocumentSilentCheckIn(documentId, ActionType.Update, DocumentFinishEditingMode.Publish)
+            InteropInstance.DocumentSilentCheckIn(documentId, ActionType.NewMajorVersion, DocumentFinishEditingMode.Publish)
         Catch ex As Exception
             ' AndAlso binds tighter than OrElse, so this reads as (inner exception is
             ' EndpointNotFoundException) OrElse (the full text contains the marker).
@@ -110,7 +110,7 @@ Partial Public Class AddinModule
         Try
             Dim documentId As Integer = GetCurrentDocumentId()
             If documentId = 0 Then Return
-            InteropInstance.DocumentSilentCheckIn(documentId, ActionType.Add, DocumentFinishEditingMode.SaveAndContinueEditing)
+            InteropInstance.DocumentSilentCheckIn(documentId, ActionType.NewMinorVersion, DocumentFinishEditingMode.SaveAndContinueEditing)
         Catch ex As Exception
             If ex.InnerException IsNot Nothing AndAlso TypeOf ex.InnerException Is System.ServiceModel.EndpointNotFoundException OrElse ex.ToString.Contains("The web service call encountered a Communication exception") Then
                 MyApplication.MsgBox_OldStyle(Label.GetLabel("@General_GartaNiaServerUnresponsive"), MsgBoxStyle.Information, "GartaNia")
@@ -183,7 +183,7 @@ Partial Public Class AddinModule
 
                     ' The extension is set before the upload so the new version is stored as
                     ' .pdf.
-                    loadedDocument.SaveExtension(".pdf")
+                    loadedDocument.SaveExtension(".pdf", True)
 
                     DocumentAction.UploadNewVersion(loadedDocument, pdfDocumentPath, Job.FindPdfOperationAllowed, DocumentVersionLogAction.PublishPdf)
 
@@ -191,7 +191,7 @@ Partial Public Class AddinModule
                     ' silent check-in.
                     If MyApplication.Provider.LoggedUserUsed Then Return
 
-                    InteropInstance.DocumentSilentCheckInForPdf(loadedDocument, ActionType.Update, DocumentFinishEditingMode.PublishAndContinueEditing)
+                    InteropInstance.DocumentSilentCheckInForPdf(loadedDocument, ActionType.NewMajorVersion, DocumentFinishEditingMode.PublishAndContinueEditing)
 
                 Else
                     MyApplication.MsgBox_OldStyle(Label.GetLabel("@Application_HomedirNotValidated"), MsgBoxStyle.OkOnly, Nothing)
@@ -244,7 +244,7 @@ Partial Public Class AddinModule
     Private Sub PdfUaAdxRibbonButton_OnClick(sender As Object, control As AddinExpress.MSO.IRibbonControl, pressed As Boolean) Handles PdfUaAdxRibbonButton.OnClick
 
         ' The license module is checked before the current document is even looked up.
-        If Not MyApplication.License.HasModule(License.LicenseType.PdfUa) Then
+        If Not MyApplication.License.HasModule(Global.GartaNia.Fundamentals.Model.License.LicenseType.PdfUaSupport) Then
             MyApplication.MsgBox(Label.GetLabel("@License_FeatureNotEnabled"))
             Exit Sub
         End If
@@ -306,7 +306,7 @@ Partial Public Class AddinModule
             If closeDocument Then
                 editingMode = DocumentFinishEditingMode.Save
             End If
-            InteropInstance.DocumentSilentCheckIn(documentId, ActionType.Add, editingMode)
+            InteropInstance.DocumentSilentCheckIn(documentId, ActionType.NewMinorVersion, editingMode)
         Catch ex As Exception
             If ex.InnerException IsNot Nothing AndAlso TypeOf ex.InnerException Is System.ServiceModel.EndpointNotFoundException OrElse ex.ToString.Contains("The web service call encountered a Communication exception") Then
                 MyApplication.MsgBox_OldStyle(Label.GetLabel("@General_GartaNiaServerUnresponsive"), MsgBoxStyle.Information, "GartaNia")
@@ -375,7 +375,7 @@ Partial Public Class AddinModule
             End If
             Dim documentId As Integer = GetCurrentDocumentId()
             If documentId = 0 Then Return
-            InteropInstance.DocumentSilentCheckIn(documentId, ActionType.Update, mode)
+            InteropInstance.DocumentSilentCheckIn(documentId, ActionType.NewMajorVersion, mode)
         Catch ex As Exception
             If ex.InnerException IsNot Nothing AndAlso TypeOf ex.InnerException Is System.ServiceModel.EndpointNotFoundException OrElse ex.ToString.Contains("The web service call encountered a Communication exception") Then
                 MyApplication.MsgBox_OldStyle(Label.GetLabel("@General_GartaNiaServerUnresponsive"), MsgBoxStyle.Information, "GartaNia")

@@ -117,8 +117,8 @@ Partial Public Class AddinModule
 
 
             'Do not change the order of IF statements for signing, because BankID will never be called as the first item in the list (only NemID and Eletrical one are returned)
-            If HostType = AddinExpress.MSO.ADXOfficeHostApp.ohaWord AndAlso CommonFunctions.DocumentPermission(documentId).HasPermission(GartaNia.Fundamentals.Enums.Function.EnableSigningOfDocuments) _
-                                            AndAlso CommonFunctions.DocumentPermission(documentId).HasPermission(GartaNia.Fundamentals.Enums.Function.createPublishedDocument) Then
+            If HostType = AddinExpress.MSO.ADXOfficeHostApp.ohaWord AndAlso CommonFunctions.DocumentPermission(documentId).HasPermission(GartaNia.Fundamentals.Enums.Function.Document_SendForSigning) _
+                                            AndAlso CommonFunctions.DocumentPermission(documentId).HasPermission(GartaNia.Fundamentals.Enums.Function.Document_VersionPublish) Then
                 If doc.Extension.ToLower.Equals(".doc") OrElse doc.Extension.ToLower.Equals(".docx") OrElse doc.Extension.ToLower.Equals(".docm") Then
                     CheckSigningButtons(documentId)
                 End If

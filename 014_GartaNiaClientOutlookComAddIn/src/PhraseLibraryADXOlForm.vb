@@ -183,7 +183,7 @@ Public Class PhraseLibraryADXOlForm
       Exit Sub
     End If
     ' A phrase whose merge type is None has no merge code to insert.
-    If docObject.PhraseMergeType = GartaNia.Fundamentals.Model.Document.PhraseMergeTypeEnum.None Then
+    If docObject.PhraseMergeType = GartaNia.Fundamentals.Model.Document.PhraseMergeTypeEnum.NoMerge Then
       MsgBox(Label.GetLabel("@PL_PheaseCannotBeMerge"), , "GartaNia")
       Exit Sub
     End If

@@ -27,7 +27,7 @@ Public Class SigningADXExcelTaskPane
                     Settings.SharedProvider = Common.MyApplication.Provider
                 End If
                 DevComponents.DotNetBar.StyleManager.ChangeStyle(
-                ConvertStyleToDevComponentsStyle(Common.MyApplication.ApplicationUserPreferences.Style), Color.Empty)
+                CommonFunctions.ConvertStyleToDevComponentsStyle(Common.MyApplication.ApplicationUserPreferences.Style), Color.Empty)
                 If Not Common.MyApplication.ApplicationUserPreferences.IsColorEmpty Then
                     DevComponents.DotNetBar.StyleManager.ColorTint = Common.MyApplication.ApplicationUserPreferences.StyleColor
                 End If

@@ -169,8 +169,8 @@ Partial Public Class Engine
 
         ' Both settings are read on every call. The first turns the feature off entirely, and
         ' the second chooses between the calling thread and a background worker.
-        Dim isOutlookSuggestedContact As Boolean = DirectCast(GartaNia.Fundamentals.Model.Setting.Value.GetValueNew(GartaNia.Client.Common.MyApplication.Provider, GartaNia.Fundamentals.Model.Setting.SettingEnum.Email_OutlookSuggestedContact), GartaNia.Fundamentals.Model.Setting.BooleanValue).Value
-        Dim isOutlookSuggestedContactInProcessMainThread As Boolean = DirectCast(GartaNia.Fundamentals.Model.Setting.Value.GetValueNew(GartaNia.Client.Common.MyApplication.Provider, GartaNia.Fundamentals.Model.Setting.SettingEnum.Email_OutlookSuggestedContactInProcessMainThread), GartaNia.Fundamentals.Model.Setting.BooleanValue).Value
+        Dim isOutlookSuggestedContact As Boolean = DirectCast(GartaNia.Fundamentals.Model.Setting.Value.GetValueNew(GartaNia.Client.Common.MyApplication.Provider, GartaNia.Fundamentals.Model.Setting.SettingEnum.Email_OutlookSuggestedContact), GartaNia.Fundamentals.Model.Setting.BooleanValue).Value(GartaNia.Fundamentals.Model.Setting.TypeSetting.UserSetting)
+        Dim isOutlookSuggestedContactInProcessMainThread As Boolean = DirectCast(GartaNia.Fundamentals.Model.Setting.Value.GetValueNew(GartaNia.Client.Common.MyApplication.Provider, GartaNia.Fundamentals.Model.Setting.SettingEnum.Email_OutlookSuggestedContactInProcessMainThread), GartaNia.Fundamentals.Model.Setting.BooleanValue).Value(GartaNia.Fundamentals.Model.Setting.TypeSetting.UserSetting)
 
         If isOutlookSuggestedContact Then
 

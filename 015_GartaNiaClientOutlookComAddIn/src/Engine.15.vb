@@ -34,10 +34,10 @@ Partial Public Class Engine
         ' Automatic login is tried first. The login form is shown only when it fails or
         ' throws.
         If TryAutologin() Then
-            CheckResult = Providers.WebService.Provider.CheckWebServerResult.OK
+            CheckResult = Providers.WebService.Provider.CheckWebServerResult.Available
             Return True
         Else
-            Dim form As New Forms.LoginForm(adLoginFailed, MyApplication.LastUsedLoginInfo)
+            Dim form As New LoginForm(adLoginFailed, MyApplication.LastUsedLoginInfo)
             form.IsCallFromAddin = True
             If form.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 ' The cancel flag is copied in both branches, so it always reflects the latest
@@ -46,7 +46,7 @@ Partial Public Class Engine
 
                 RecreateProvidersForUser(form.User, form.User.Account, form.PasswordText)
 
-                CheckResult = Providers.WebService.Provider.CheckWebServerResult.OK
+                CheckResult = Providers.WebService.Provider.CheckWebServerResult.Available
                 Return True
             Else
                 AuthenticationCanceledByUser = form.AuthenticationCanceledByUser

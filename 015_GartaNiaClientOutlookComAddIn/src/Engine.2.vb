@@ -25,7 +25,7 @@ Partial Public Class Engine
         If emailAttachDocument.SelectedNodes Is Nothing OrElse emailAttachDocument.SelectedNodes.Count = 0 Then
             Return Nothing
         End If
-        RunningProcess.ShowProgress(Label.GetLabel("@General_LoadingDocuments"))
+        RunningProcess.ShowProgress(Label.GetLabel("@General_LoadingDocuments"), False)
         Dim showWarningMessage As Boolean = True
         Dim reducedDocuments As New GartaNiaDictionary(Of Document, String())
         Dim versionFilter As String = String.Empty
@@ -39,7 +39,7 @@ Partial Public Class Engine
                 ' then shown again.
                 RunningProcess.HideProgress()
                 MyApplication.MsgBox_Old(message, MsgBoxStyle.Information, Label.GetLabel("@General_GartaNia"))
-                RunningProcess.ShowProgress(Label.GetLabel("@General_LoadingDocuments"))
+                RunningProcess.ShowProgress(Label.GetLabel("@General_LoadingDocuments"), False)
                 Continue For
             End If
             ' Only the first matching warning is kept. A 0.0 version is reported differently
@@ -75,7 +75,7 @@ Partial Public Class Engine
     ''' progress window is still shown on return, so the caller must hide it.
     ''' </summary>
     Private Function GetDocumentToShowAsPdf(ByVal nodeId As Integer) As GartaNiaDictionary(Of Document, String())
-        RunningProcess.ShowProgress(Label.GetLabel("@General_LoadingDocuments"))
+        RunningProcess.ShowProgress(Label.GetLabel("@General_LoadingDocuments"), False)
         Dim reducedDocuments As New GartaNiaDictionary(Of Document, String())
         Dim versionFilter As String = String.Empty
         Dim warningMessage As String = String.Empty
@@ -84,7 +84,7 @@ Partial Public Class Engine
             Dim message As String = Label.GetLabel("@General_DocumentXDeleted", nodeId.ToString())
             RunningProcess.HideProgress()
             MyApplication.MsgBox_Old(message, MsgBoxStyle.Information, Label.GetLabel("@General_GartaNia"))
-            RunningProcess.ShowProgress(Label.GetLabel("@General_LoadingDocuments"))
+            RunningProcess.ShowProgress(Label.GetLabel("@General_LoadingDocuments"), False)
             Return reducedDocuments
         End If
         If loadedDocument.IsLinkedDocument Then
@@ -446,7 +446,7 @@ Partial Public Class Engine
 
     Public ReadOnly Property IsEnabledAdvancedPanel As Boolean
         Get
-            Return CType(Settings.AllSettings(Setting.SettingEnum.BoolShowAdvancedDetailsWhenCheckInDocument).Value, Setting.DropDownValueNew).Value(Setting.TypeSetting.Client) = 10017
+            Return CType(Settings.AllSettings(Setting.SettingEnum.BoolShowAdvancedDetailsWhenCheckInDocument).Value, Setting.DropDownValueNew).Value(Setting.TypeSetting.UserSetting) = 10017
         End Get
     End Property
 

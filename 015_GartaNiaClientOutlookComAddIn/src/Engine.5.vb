@@ -386,7 +386,7 @@ Partial Public Class Engine
             Return False
         End If
 
-        GartaNia.GartaNiaEnvironments.SetDefaultSystemLog(GartaNia.SystemLogType.COMAddIn)
+        GartaNia.GartaNiaEnvironments.SetDefaultSystemLog(GartaNia.SystemLogType.Gartania_AddIn)
 
         Try
             ' A failure while clearing the cache must not block archiving.

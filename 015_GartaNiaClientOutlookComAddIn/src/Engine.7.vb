@@ -206,7 +206,7 @@ Partial Public Class Engine
         ' The document permission is consulted only when the agenda branch didn't already
         ' decide.
         If needCheckDocumentPermission Then
-            allowSwitchToEditMode = CommonFunctions.DocumentPermission(GartaniaDocument.Id).HasPermission(GartaNia.Fundamentals.Enums.Function.Documents_EditContentForDocumentWithLatestVersion)
+            allowSwitchToEditMode = CommonFunctions.DocumentPermission(GartaniaDocument.Id).HasPermission(GartaNia.Fundamentals.Enums.Function.Document_CheckOut)
         End If
 
         If allowSwitchToEditMode = False Then
@@ -238,7 +238,7 @@ Partial Public Class Engine
             Exit Sub
         End If
 
-        Dim checkOutFolder As String = GartaniaDocument.HomeDirectoryPath(GartaNia.Fundamentals.Model.Document.PathType.CheckOut, Nothing)
+        Dim checkOutFolder As String = GartaniaDocument.HomeDirectoryPath(GartaNia.Fundamentals.Model.Document.PathType.CheckOut)
         ' The name is built for the latest version, which after the check above is the version
         ' that is open.
         Dim checkoutFileName As String = GartaniaDocument.FileName(GartaNia.Fundamentals.Model.Document.PathType.CheckOut, GartaniaDocument.LatestVersion.Version, MyApplication.License, "", "", False, False, 50)

@@ -158,14 +158,14 @@ Partial Public Class Engine
                     If showTrace OrElse Not resultOfDeleting Then
                         Dim correlationID As String = "13815401"
                         GartaNia.Fundamentals.Model.Log.LogException.MultipleLog(
-                                MyApplication.Provider, correlationID, track1, GartaNia.Fundamentals.Model.Log.ExceptionType.OtherHandledException)
+                                MyApplication.Provider, correlationID, track1, GartaNia.Fundamentals.Model.Log.ExceptionType.OtherHandledException, True, 3)
                     End If
                 Catch ex As Exception
                     'nothing to do in the catch block.
                 End Try
             End If
         Catch ex As Exception
-            GartaNia.Fundamentals.Model.Log.LogException.LogFromWordAddIn(Provider, ex.ToString)
+            GartaNia.Fundamentals.Model.Log.LogException.LogFromWordAddIn(Provider, ex.ToString, True)
             Track("TryDeleteFile: " & vbNewLine & path & vbNewLine & ex.ToString)
         End Try
     End Sub
@@ -298,15 +298,15 @@ Partial Public Class Engine
     ''' </summary>
     Private Function GetMessageByCheckResult(ByVal checkResult As GartaNia.Fundamentals.Model.Providers.WebService.Provider.CheckWebServerResult) As String
         Select Case checkResult
-            Case Provider.CheckWebServerResult.OK
+            Case Provider.CheckWebServerResult.Available
                 Return ""
-            Case Provider.CheckWebServerResult.DepartmentNotFound
+            Case Provider.CheckWebServerResult.DatabaseNotAccessible
                 Return "Database is not accessible. Contact administrator for details."
-            Case Provider.CheckWebServerResult.CantConnectToWebServer
+            Case Provider.CheckWebServerResult.NotAvailable
                 Return "Server is not available. Contact administrator for details."
-            Case Provider.CheckWebServerResult.UserNotFoundByAD
+            Case Provider.CheckWebServerResult.NotAvailableForADUser
                 Return "Server is not available for current AD user. Contact administrator for details."
-            Case Provider.CheckWebServerResult.UserNotFoundById
+            Case Provider.CheckWebServerResult.NotAvailableForCurrentUser
                 Return "Server is not available for current user. Contact administrator for details."
             Case Else
                 Return "Server is not available. Contact administrator for details."
@@ -337,7 +337,7 @@ Partial Public Class Engine
             Track("StartCheckProcess called: AddinModule_OnError")
             StartCheckProcess(ConnectionCheckMode.Sync)
         Else
-            Dim msg As New ExceptionMessage(e.ADXError)
+            Dim msg As New Forms.ExceptionMessage(e.ADXError)
             msg.ShowDialog()
         End If
         e.Handled = True

@@ -185,7 +185,7 @@ Partial Public Class Engine
     Private Shared TrackWriteDisabledUntil As DateTime = DateTime.MinValue
     Private Shared ReadOnly TrackWriteLock As Object = New Object()
     Public Shared ConnectionCheckInProgress As Boolean = False
-    Private Shared _CheckResult As GartaNia.Fundamentals.Model.Providers.WebService.Provider.CheckWebServerResult = GartaNia.Fundamentals.Model.Providers.WebService.Provider.CheckWebServerResult.Success
+    Private Shared _CheckResult As GartaNia.Fundamentals.Model.Providers.WebService.Provider.CheckWebServerResult = GartaNia.Fundamentals.Model.Providers.WebService.Provider.CheckWebServerResult.Available
     Private Shared _HideProviderException As Boolean = False
     Private Shared _UserHasClientAccess As Boolean = True
 
@@ -353,21 +353,21 @@ Partial Public Class Engine
                                 ' gets the active version. With a latest version of 3.0, everyone
                                 ' gets the active version.
                                 If doc.LatestVersion.MinorVersion > 0 Then
-                                    If Not CommonFunctions.DocumentPermission(doc.Id).HasPermission(GartaNia.Fundamentals.Enums.Function.DocumentEdit) AndAlso Not CommonFunctions.DocumentPermission(doc.Id).HasPermission(GartaNia.Fundamentals.Enums.Function.DocumentShowMinorVersions) Then
-                                        showType = GartaNia.Fundamentals.Model.DocumentVersion.ShowDocumentTypeVersion.ActiveVersion
+                                    If Not CommonFunctions.DocumentPermission(doc.Id).HasPermission(GartaNia.Fundamentals.Enums.Function.Document_CheckOut) AndAlso Not CommonFunctions.DocumentPermission(doc.Id).HasPermission(GartaNia.Fundamentals.Enums.Function.Document_ShowOthersUnpublishedDocuments) Then
+                                        showType = GartaNia.Fundamentals.Model.DocumentVersion.ShowDocumentTypeVersion.ShowLastPublish
                                     Else
-                                        showType = GartaNia.Fundamentals.Model.DocumentVersion.ShowDocumentTypeVersion.LatestVersion
+                                        showType = GartaNia.Fundamentals.Model.DocumentVersion.ShowDocumentTypeVersion.ShowLastDraft
                                     End If
                                 Else
-                                    showType = GartaNia.Fundamentals.Model.DocumentVersion.ShowDocumentTypeVersion.ActiveVersion
+                                    showType = GartaNia.Fundamentals.Model.DocumentVersion.ShowDocumentTypeVersion.ShowLastPublish
                                 End If
-                                If showType = GartaNia.Fundamentals.Model.DocumentVersion.ShowDocumentTypeVersion.ActiveVersion Then
+                                If showType = GartaNia.Fundamentals.Model.DocumentVersion.ShowDocumentTypeVersion.ShowLastPublish Then
                                     Try
                                         Dim reason As CommonDocumentAction.CantShowDocumentReason = CommonDocumentAction.CantShowDocumentReason.None
                                         ' On refusal the progress indicator is hidden so the
                                         ' message box is not covered, then shown again before
                                         ' moving on to the next document.
-                                        If Not CommonDocumentAction.ShowActiveVersion(doc, MyApplication.Provider, True, False, App.RunningProcess.GetProgress(), False, reason, False, False, True, GartaNia.Fundamentals.Model.Document.PathType.Attachment) Then
+                                        If Not CommonDocumentAction.ShowActiveVersion(doc, MyApplication.Provider, True, False, App.RunningProcess.GetProgress(), False, reason, False, False, True, GartaNia.Fundamentals.Model.Document.PathType.SendTo) Then
                                             App.RunningProcess.HideProgress()
                                             MyApplication.MsgBox_Old(Label.GetLabel("@General_DocNoActiveVersNumber", New String() {doc.Title}), MsgBoxStyle.Exclamation, Label.GetLabel("@General_ConflictWithDoc"))
                                             App.RunningProcess.ShowProgress(Label.GetLabel("@General_LoadingDocuments"), False, Nothing)
@@ -396,11 +396,11 @@ Partial Public Class Engine
                                         mail.Attachments.Add(GetSendPath(doc, showType), Reflection.Missing.Value, Reflection.Missing.Value, doc.Title & doc.Extension)
                                         ' Sending is logged only after Outlook has accepted the
                                         ' attachment, so a failed Add leaves no log entry.
-                                        GartaNia.Fundamentals.Model.Log.LogEntry.Log(MyApplication.Provider, doc.Id, GartaNia.Fundamentals.Enums.TableId.Documents, MyApplication.Provider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.SendAsAttachment, "", GartaNia.Fundamentals.Model.Log.LogEntry.GetActiveVersionAsEntryData(doc), 0)
+                                        GartaNia.Fundamentals.Model.Log.LogEntry.Log(MyApplication.Provider, doc.Id, GartaNia.Fundamentals.Enums.TableId.Documents, MyApplication.Provider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.SendDocumentTo, "", GartaNia.Fundamentals.Model.Log.LogEntry.GetActiveVersionAsEntryData(doc), 0)
                                     End If
                                     If TypeOf genericItem Is Outlook.AppointmentItem Then
                                         appointment.Attachments.Add(GetSendPath(doc, showType), Reflection.Missing.Value, Reflection.Missing.Value, doc.Title & doc.Extension)
-                                        GartaNia.Fundamentals.Model.Log.LogEntry.Log(MyApplication.Provider, doc.Id, GartaNia.Fundamentals.Enums.TableId.Documents, MyApplication.Provider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.SendAsAttachment, "", GartaNia.Fundamentals.Model.Log.LogEntry.GetActiveVersionAsEntryData(doc), 0)
+                                        GartaNia.Fundamentals.Model.Log.LogEntry.Log(MyApplication.Provider, doc.Id, GartaNia.Fundamentals.Enums.TableId.Documents, MyApplication.Provider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.SendDocumentTo, "", GartaNia.Fundamentals.Model.Log.LogEntry.GetActiveVersionAsEntryData(doc), 0)
                                     End If
                                 End If
                             Next
@@ -465,13 +465,13 @@ Partial Public Class Engine
                     ' Same version rule as for plain attachments, so a PDF never exposes a version
                     ' the user could not receive as a file.
                     If doc.LatestVersion.MinorVersion > 0 Then
-                        If Not CommonFunctions.DocumentPermission(doc.Id).HasPermission(GartaNia.Fundamentals.Enums.Function.DocumentEdit) AndAlso Not CommonFunctions.DocumentPermission(doc.Id).HasPermission(GartaNia.Fundamentals.Enums.Function.DocumentShowMinorVersions) Then
-                            showType = GartaNia.Fundamentals.Model.DocumentVersion.ShowDocumentTypeVersion.ActiveVersion
+                        If Not CommonFunctions.DocumentPermission(doc.Id).HasPermission(GartaNia.Fundamentals.Enums.Function.Document_CheckOut) AndAlso Not CommonFunctions.DocumentPermission(doc.Id).HasPermission(GartaNia.Fundamentals.Enums.Function.Document_ShowOthersUnpublishedDocuments) Then
+                            showType = GartaNia.Fundamentals.Model.DocumentVersion.ShowDocumentTypeVersion.ShowLastPublish
                         Else
-                            showType = GartaNia.Fundamentals.Model.DocumentVersion.ShowDocumentTypeVersion.LatestVersion
+                            showType = GartaNia.Fundamentals.Model.DocumentVersion.ShowDocumentTypeVersion.ShowLastDraft
                         End If
                     Else
-                        showType = GartaNia.Fundamentals.Model.DocumentVersion.ShowDocumentTypeVersion.ActiveVersion
+                        showType = GartaNia.Fundamentals.Model.DocumentVersion.ShowDocumentTypeVersion.ShowLastPublish
                     End If
                     ' The chosen version is stored by document id because both the conversion and
                     ' GetSendPath later look it up there.
@@ -486,11 +486,11 @@ Partial Public Class Engine
                         If TypeOf genericItem Is Outlook.MailItem Then
                             mail.Attachments.Add(GetSendPath(doc, showTypes(doc.Id)), Reflection.Missing.Value, Reflection.Missing.Value, doc.Title & ".pdf")
                             ' Logged as a PDF send, separately from plain attachments.
-                            GartaNia.Fundamentals.Model.Log.LogEntry.Log(MyApplication.Provider, doc.Id, GartaNia.Fundamentals.Enums.TableId.Documents, MyApplication.Provider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.SendAsPdfAttachment, "", GartaNia.Fundamentals.Model.Log.LogEntry.GetActiveVersionAsEntryData(doc), 0)
+                            GartaNia.Fundamentals.Model.Log.LogEntry.Log(MyApplication.Provider, doc.Id, GartaNia.Fundamentals.Enums.TableId.Documents, MyApplication.Provider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.SendAsPDFTo, "", GartaNia.Fundamentals.Model.Log.LogEntry.GetActiveVersionAsEntryData(doc), 0)
                         End If
                         If TypeOf genericItem Is Outlook.AppointmentItem Then
                             appointment.Attachments.Add(GetSendPath(doc, showTypes(doc.Id)), Reflection.Missing.Value, Reflection.Missing.Value, doc.Title & ".pdf")
-                            GartaNia.Fundamentals.Model.Log.LogEntry.Log(MyApplication.Provider, doc.Id, GartaNia.Fundamentals.Enums.TableId.Documents, MyApplication.Provider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.SendAsPdfAttachment, "", GartaNia.Fundamentals.Model.Log.LogEntry.GetActiveVersionAsEntryData(doc), 0)
+                            GartaNia.Fundamentals.Model.Log.LogEntry.Log(MyApplication.Provider, doc.Id, GartaNia.Fundamentals.Enums.TableId.Documents, MyApplication.Provider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.SendAsPDFTo, "", GartaNia.Fundamentals.Model.Log.LogEntry.GetActiveVersionAsEntryData(doc), 0)
                         End If
                     End If
                 Next

@@ -1373,7 +1373,7 @@ Partial Public Class OutlookMail
                                 End If
                             End If
                         Else
-                            If attachmentToAdd.AttachMethod = Common.ImportOutlookMessages.MailAttachment.OutlookAttachMethod.olOutlookItem Then
+                            If attachmentToAdd.AttachMethod = Common.ImportOutlookMessages.MailAttachment.OutlookAttachMethod.AttachEmbeddedMessage Then
                                 attachmentToAdd.Extension = ".msg"
                             Else
                                 attachmentToAdd.Extension = Path.GetExtension(sameAttachment.FileName).ToLowerInvariant
@@ -1411,7 +1411,7 @@ Partial Public Class OutlookMail
                             If String.IsNullOrWhiteSpace(extension) Then extension = String.Empty
                             Dim filenameWhitoutExtension As String = Path.GetFileNameWithoutExtension(filename)
                             ' Zip names are cut to 20 characters before the extension.
-                            If extension.IsExactExtension("zip") AndAlso filenameWhitoutExtension.Length > 20 Then
+                            If IsExactExtension(extension, "zip") AndAlso filenameWhitoutExtension.Length > 20 Then
                                 filenameWhitoutExtension = filenameWhitoutExtension.Substring(0, 20)
                             End If
                             attachmentToAdd.Name = filenameWhitoutExtension
@@ -1420,13 +1420,13 @@ Partial Public Class OutlookMail
                             attachmentToAdd.GUID = Guid.NewGuid.ToString
                             Me.Attachments.Add(attachmentToAdd)
                             '#915 how to process a zip file
-                            If extension.IsExactExtension("zip") AndAlso Settings.GetBooleanSettingValueFromDropDown(Fundamentals.Model.Setting.SettingEnum.ReadOnlyAttachment) Then
+                            If IsExactExtension(extension, "zip") AndAlso Settings.GetBooleanSettingValueFromDropDown(Fundamentals.Model.Setting.SettingEnum.ReadOnlyAttachment) Then
                                 Dim userHomeDirectory = MyApplication.CurrentUserHomeDirectory
                                 Dim newDirectoryName = Guid.NewGuid.ToString
                                 Dim tempFolderName As String = Path.Combine($"{userHomeDirectory}\GartaNia\Read Only", newDirectoryName)
                                 CheckExistsOrCreateFolder(tempFolderName)
                                 Dim tempFile As String = Path.Combine(tempFolderName, filenameWhitoutExtension & "." & extension)
-                                DeleteFile(tempFile)
+                                DeleteFile(tempFile, Nothing)
                                 attachmentToAdd.OutlookAttachment.SaveAsFile(tempFile)
                                 attachmentToAdd.FileLocation = tempFile
                                 Try

@@ -170,7 +170,7 @@ Partial Public Class Engine
                         Track("ConnectionCheckBackgroundWorker_DoWork. Provider.CheckWebServer: CheckResult = " & CheckResult.ToString)
                         Track("ConnectionCheckBackgroundWorker_DoWork. Provider.CheckWebServer: LastError = " & lastError)
 
-                        If CheckResult = Fundamentals.Model.Providers.WebService.Provider.CheckWebServerResult.Success Then
+                        If CheckResult = Fundamentals.Model.Providers.WebService.Provider.CheckWebServerResult.Available Then
 
                             ' The Provider is created only once, and later successes reuse it.
                             If Provider Is Nothing Then
@@ -240,10 +240,10 @@ Partial Public Class Engine
                 Track("ConnectionCheckBackgroundWorker_DoWork. Check user has AccessClient")
                 If Provider.CurrentUser Is Nothing Then
                     'ATTENTION!!! user is login to windows domain but not in GartaNia!!
-                    Dim msg As String = Fundamentals.Model.Log.Label.GetLabel("@general_usernotfound")
+                    Dim msg As String = Fundamentals.Label.GetLabel("@general_usernotfound")
                     SetErrorLoadState(New Exception(msg))
                 ElseIf Not Provider.CurrentUser.AccessClient Then
-                    Dim msg As String = Fundamentals.Model.Log.Label.GetLabel("@General_NoClientAccess", Provider.CurrentUser.UserDomainAndAccount)
+                    Dim msg As String = Fundamentals.Label.GetLabel("@General_NoClientAccess", Provider.CurrentUser.UserDomainAndAccount)
                     SetErrorLoadState(New Exception(msg))
                 Else
                     Track("ConnectionCheckBackgroundWorker_DoWork. AfterInitializeProvider")
@@ -270,12 +270,12 @@ Partial Public Class Engine
 
                     ' A text starting with "@" is a label key and is resolved to its text.
                     If Not String.IsNullOrEmpty(error_msg) AndAlso error_msg.StartsWith("@") Then
-                        error_msg = Fundamentals.Model.Log.Label.GetLabelIfIsLabel(error_msg)
+                        error_msg = Fundamentals.Label.GetLabelIfIsLabel(error_msg)
                     End If
 
                     If Not String.IsNullOrEmpty(lastError) Then
                         If lastError.StartsWith("@") Then
-                            lastError = Fundamentals.Model.Log.Label.GetLabelIfIsLabel(lastError)
+                            lastError = Fundamentals.Label.GetLabelIfIsLabel(lastError)
                         End If
                         ' For example "Cannot connect" and "timeout" give "Cannot connect:"
                         ' followed by a new line and "timeout".
@@ -292,7 +292,7 @@ Partial Public Class Engine
                 ShowSaveButtonDependingOnConfigSetting()
                 _AddinModule.SaveToDNButton.Enabled = True
                 If Not Provider Is Nothing Then
-                    _AddinModule.SaveToDNButton.Caption = Fundamentals.Model.Log.Label.GetLabel("@outlookwizard_saveingartania")
+                    _AddinModule.SaveToDNButton.Caption = Fundamentals.Label.GetLabel("@outlookwizard_saveingartania")
                 End If
                 _AddinModule.ErrorLoadingDNButton.Visible = False
                 'if state then buttons may still be disabled (SaveToDN ...) in design!
@@ -396,12 +396,12 @@ Partial Public Class Engine
         Track("Engine - ResetConfigMechanism")
         Dim flags As System.Reflection.BindingFlags = System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Static
         ' These are private ConfigurationManager fields, reached by reflection. Clearing them
-        ' makes the next configuration access read the config files again. If a field or type is
-        ' missing, GetField returns Nothing or First throws.
-        GetType(System.Configuration.ConfigurationManager).GetField("s_initState", flags).SetValue(Nothing, 0)
-        GetType(System.Configuration.ConfigurationManager).GetField("s_configSystem", flags).SetValue(Nothing, Nothing)
+        ' makes the next configuration access read the config files again. A runtime whose
+        ' ConfigurationManager lacks a field or type (Mono) skips that one.
+        GetType(System.Configuration.ConfigurationManager).GetField("s_initState", flags)?.SetValue(Nothing, 0)
+        GetType(System.Configuration.ConfigurationManager).GetField("s_configSystem", flags)?.SetValue(Nothing, Nothing)
         Dim types As Type() = GetType(System.Configuration.ConfigurationManager).Assembly.GetTypes()
-        types.Where(Function(x) x.FullName = "System.Configuration.ClientConfigPaths").First().GetField("s_current", flags).SetValue(Nothing, Nothing)
+        types.Where(Function(x) x.FullName = "System.Configuration.ClientConfigPaths").FirstOrDefault()?.GetField("s_current", flags)?.SetValue(Nothing, Nothing)
     End Sub
 
     Public Function TakeInstanceName(serverURL As String) As String

@@ -187,6 +187,14 @@ Public Class DataStore
         Save()
     End Sub
 
+    ''' <summary>
+    ''' Adds a node (a new document ...) to the tree.
+    ''' </summary>
+    Public Sub AddNode(ByVal node As XElement)
+        Section("nodes").Add(node)
+        Save()
+    End Sub
+
 #End Region
 
 End Class

@@ -6,7 +6,7 @@
 ' for an error. Jobs it does not know get such an exception and are logged to the console.
 Imports System.IO
 
-Public Class JobHandler
+Partial Public Class JobHandler
 
     Private Const ACTIVE_SESSION_MINUTES As Integer = 10
     Private Const NODETYPE_DOCUMENT As Integer = 5
@@ -49,10 +49,9 @@ Public Class JobHandler
         Dim p As Dictionary(Of String, String) = ReadParameters(request)
         Dim answer As String
         Try
-            If caller.WithAuthentication AndAlso Not String.IsNullOrEmpty(caller.UserName) AndAlso
-               _Data.FindUserByPassword(caller.UserName, String.Empty, caller.Password) Is Nothing Then
+            If caller.WithAuthentication AndAlso _Data.FindUserByPassword(caller.UserName, String.Empty, caller.Password) Is Nothing Then
                 ' The signed-in user's credentials travel with every call of the authenticated
-                ' methods; a wrong pair is the server's authentication failure.
+                ' methods; a wrong or missing pair is the server's authentication failure.
                 answer = ExceptionAnswer("UserNotFoundException", String.Format("User '{0}' was not found or the password is wrong.", caller.UserName), "WebService.PerformAuthentication")
             Else
                 If Not String.IsNullOrEmpty(caller.InstanceGuid) Then _Sessions(caller.InstanceGuid) = DateTime.Now
@@ -137,6 +136,21 @@ Public Class JobHandler
                 Return ListAnswer(_Data.Records("ModificationLog"))
             Case "LoadAllView"
                 Return ListAnswer(_Data.Records("View"))
+            Case "MetaForm_FieldLoadAll"
+                Return ListAnswer(_Data.Records("Field"))
+
+            ' ---- workflows, their versions and the versions' properties and methods (JobHandler.Workflow.vb) ----
+            Case "WorkflowLoadAll", "WorkflowLoadByTableId", "WorkflowLoadById", "WorkflowSave",
+                 "GetWorkflowVersionsByWorkflowId", "GetLatestWorkflowVersionByIdWorkflowId", "GetLatestWorkflowPublishVersionByIdWorkflowId",
+                 "GetWorkflowVersionById", "SaveWorkflowVersion",
+                 "WorkflowVersionProperty_LoadByWrokflowVersion", "WorkflowVersionProperty_Save", "WorkflowVersionProperty_Delete",
+                 "GetWorkflowVersionMethodListByWorkflowVersionId", "SaveWorkflowVersionMethod", "DeleteWorkflowVersionMethod"
+                Return RunWorkflowJob(name, p, caller)
+
+            ' ---- an import: content uploaded in packages, the documents made from it (JobHandler.Import.vb) ----
+            Case "UploadDocumentContentPackageContent", "GetDocumentContentPackageContent", "DocumentImportCreateFromEmailAttachment",
+                 "MetaForm_Field_Model_LoadResponsibleField", "GetPathPathElement", "SaveEmailDestinationLog"
+                Return RunImportJob(name, p, caller)
 
             ' ---- the server's general data: its version, and the session's admin mode ----
             Case "Invariant_Check_ServerVersion"

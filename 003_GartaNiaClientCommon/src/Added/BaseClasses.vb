@@ -51,8 +51,8 @@ Namespace Global.GartaNia.Client.UserInterface.BaseClasses
     ''' the object (ObjectData, bound through BindingSource), read-only state, validation, saving
     ''' and the events the edit fields handle. Key names the open document so it is opened once.
     ''' </summary>
-    Public Class GartaNiaObjectDocumentBase
-        Inherits System.Windows.Forms.UserControl
+    Partial Public Class GartaNiaObjectDocumentBase
+        Inherits DocumentBase
 
         Public Class SaveObjectEventArgs
             Inherits EventArgs

@@ -28,7 +28,7 @@ Namespace Global.GartaNia.Client
     ''' A ribbon button of the client's forms: a DotNetBar button that also holds the job it starts,
     ''' the help page it opens, its description and the hot keys shown beside its text.
     ''' </summary>
-    Public Class GartaNiaRibbonButton
+    Partial Public Class GartaNiaRibbonButton
         Inherits DevComponents.DotNetBar.ButtonItem
 
         Public Sub New()
@@ -88,7 +88,7 @@ Namespace Global.GartaNia.Client.App
     ''' EndIfProgressRunning); the shared members drive the one progress window of the program
     ''' (ShowProgress, HideProgress, PauseProgress, RestartProgress).
     ''' </summary>
-    Public Class RunningProcess
+    Partial Public Class RunningProcess
         Private Shared _Shared As RunningProcess
         Private Shared _SharedPaused As Boolean
 

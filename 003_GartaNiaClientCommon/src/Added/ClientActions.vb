@@ -4,9 +4,8 @@
 
 Namespace Global.GartaNia.Client.ActionModel
     ''' <summary>
-    ''' A job the user starts on a node of the tree (Job, on Id/Type under ParentId/ParentType).
-    ''' New Action(item).Execute runs the job of item and leaves the id of what it made in
-    ''' item.ActionId.
+    ''' Runs an action (ActionBase): New Action(item).Execute runs the job of item and leaves the
+    ''' id of what it made in item.ActionId.
     ''' </summary>
     Public Class Action
         Public Enum ActionType
@@ -16,27 +15,59 @@ Namespace Global.GartaNia.Client.ActionModel
             Delete
         End Enum
 
+        ''' <summary>
+        ''' Who started a job. Names that callers use for the same starter are other names of the
+        ''' same value (listed before the main name).
+        ''' </summary>
         Public Enum OpenerType
-            GUI = 0
-            User = 1
+            UnDefined = 0 ' another name of None
+            unknown = 0 ' another name of None
+            [Default] = 0 ' another name of None
+            [Nothing] = 0 ' another name of None
+            None = 0
+            GUI
+            User
+            Tree
+            TreeView
+            GartaniaTreeView
+            FromTree
+            OUTree
+            Node
+            NodeSelector
+            Explorer
+            GartaNiaExplorer
+            MainExplorer
+            ExplorerListView
+            Grid
+            List
+            OUItem
+            OU
+            OUBrowser
+            PictureExplorer
+            ContactTree
+            ContactGroupExplorer
+            ContextMenu
+            Menu
+            MenuItem
+            Ribbon
+            RibbonButton
+            ToolBar
+            Panel
+            Dashboard
+            Desktop
+            AlertForm
+            DocumentOpener
+            Other
         End Enum
 
-        Private ReadOnly _Item As Action
+        Private ReadOnly _Item As ActionBase
 
         Public Sub New()
         End Sub
 
-        Public Sub New(item As Action)
+        Public Sub New(item As ActionBase)
             _Item = item
         End Sub
-
-        Public Property Job As Global.GartaNia.Fundamentals.Enums.Job
-        Public Property Id As Integer
-        Public Property Type As Global.GartaNia.Fundamentals.Enums.NodeType
-        Public Property Name As String
-        Public Property ParentId As Integer
-        Public Property ParentType As Global.GartaNia.Fundamentals.Enums.NodeType
-        Public Property ActionId As Integer
 
         ''' <summary>Runs the job of the item this action was made for; Cancel when there is none.</summary>
         Public Function Execute() As System.Windows.Forms.DialogResult
@@ -44,27 +75,21 @@ Namespace Global.GartaNia.Client.ActionModel
             Return _Item.ExecuteJob()
         End Function
 
-        Protected Overridable Function ExecuteJob() As System.Windows.Forms.DialogResult
-            Return System.Windows.Forms.DialogResult.Cancel
-        End Function
     End Class
 
     ''' <summary>
     ''' The file jobs: NewFile asks for the file type (NewFileDialog), opens the new file's form
     ''' under the node Id/Type and leaves the saved file's id in ActionId.
     ''' </summary>
-    Public Class FileAction
-        Inherits Action
-
-        ' Who started the job.
-        Public Shadows Property OpenerType As Action.OpenerType
+    Partial Public Class FileAction
+        Inherits ActionBase
 
         ''' <summary>The form of file built from the file type's design form.</summary>
         Public Shared Function GetDesign(form As Global.GartaNia.Fundamentals.Model.MetaForms.Form, file As Global.GartaNia.Fundamentals.Model.File, typeOpenForm As Global.GartaNia.Client.UserInterface.Designer.NewModelFormDesignBase.OpenFormMode, Optional title As String = "") As Global.GartaNia.Client.UserInterface.Designer.FileFormDesign
             Return New Global.GartaNia.Client.UserInterface.Designer.FileFormDesign(form, file, typeOpenForm, title)
         End Function
 
-        Protected Overrides Function ExecuteJob() As System.Windows.Forms.DialogResult
+        Protected Friend Overrides Function ExecuteJob() As System.Windows.Forms.DialogResult
             If Job <> Global.GartaNia.Fundamentals.Enums.Job.NewFile Then Return System.Windows.Forms.DialogResult.Cancel
             Dim provider As Global.GartaNia.Fundamentals.Model.Provider = Global.GartaNia.Client.Common.MyApplication.Provider
             Using dialog As New Global.GartaNia.Client.UI.Forms.File.NewFileDialog(Id, Type)
@@ -90,15 +115,12 @@ Namespace Global.GartaNia.Client.ActionModel
     ''' The file folder jobs: NewFileFolder opens a new folder's form under the node Id/Type and
     ''' leaves the saved folder in CurrentFileFolder (and its id in ActionId).
     ''' </summary>
-    Public Class FileFolderAction
-        Inherits Action
-
-        ' Who started the job.
-        Public Shadows Property OpenerType As Action.OpenerType
+    Partial Public Class FileFolderAction
+        Inherits ActionBase
 
         Public Property CurrentFileFolder As Global.GartaNia.Fundamentals.Model.FileFolder
 
-        Protected Overrides Function ExecuteJob() As System.Windows.Forms.DialogResult
+        Protected Friend Overrides Function ExecuteJob() As System.Windows.Forms.DialogResult
             If Job <> Global.GartaNia.Fundamentals.Enums.Job.NewFileFolder Then Return System.Windows.Forms.DialogResult.Cancel
             Dim folder As Global.GartaNia.Fundamentals.Model.FileFolder = Global.GartaNia.Fundamentals.Model.FileFolder.Create(Global.GartaNia.Client.Common.MyApplication.Provider)
             folder.ParentId = Id
@@ -117,7 +139,7 @@ End Namespace
 
 Namespace Global.GartaNia.Client
     ''' <summary>The document jobs of the client that the wizards call.</summary>
-    Public NotInheritable Class CommonDocumentAction
+    Partial Public NotInheritable Class CommonDocumentAction
         Private Sub New()
         End Sub
 
@@ -248,7 +270,7 @@ End Namespace
 
 Namespace Global.GartaNia.Client.Icons
     ''' <summary>What a document's picture shows: its image, extension, size and marks.</summary>
-    Public Class DocumentImageParams
+    Partial Public Class DocumentImageParams
         Public Property ImageEnum As Global.GartaNia.Fundamentals.Enums.Images
         Public Property Extension As String = String.Empty
         Public Property ImageResolution As Global.GartaNia.Fundamentals.Enums.ImageResolution = Global.GartaNia.Fundamentals.Enums.ImageResolution.r16x16
@@ -260,7 +282,7 @@ Namespace Global.GartaNia.Client.Icons
     End Class
 
     ''' <summary>The pictures of documents.</summary>
-    Public NotInheritable Class DocumentImages
+    Partial Public NotInheritable Class DocumentImages
         Private Sub New()
         End Sub
 

@@ -273,7 +273,7 @@ Namespace Global.GartaNia.Client.UI.GartaniaTreeView
     ''' Nodes can be checked and marked for verification; searches put their results at the root.
     ''' </summary>
     Public Class FileLocationTreeView
-        Inherits DevComponents.AdvTree.AdvTree
+        Inherits GartaniaTreeView
 
         Private Const DummyNodeName As String = "__dummy__"
         Private ReadOnly _NodesToVerify As New List(Of DevComponents.AdvTree.Node)
@@ -371,17 +371,21 @@ Namespace Global.GartaNia.Client.UI.GartaniaTreeView
             Return node
         End Function
 
-        ''' <summary>Loads the children of parent from the provider again, replacing the old ones.</summary>
-        Public Sub UpdateChildNodes(parent As DevComponents.AdvTree.Node, expand As Boolean, Optional keepSelection As Boolean = True, Optional nodeToSelect As Global.GartaNia.Fundamentals.Model.Nodes.NodeBase = Nothing, Optional showDocuments As Boolean = False, Optional searchText As String = Nothing)
+        ''' <summary>
+        ''' Loads the children of parent from the provider again (or shows childNodes when given),
+        ''' replacing the old ones.
+        ''' </summary>
+        Public Sub UpdateChildNodes(parent As DevComponents.AdvTree.Node, expand As Boolean, Optional keepSelection As Boolean = True, Optional childNodes As Global.GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Global.GartaNia.Fundamentals.Model.Nodes.NodeBase) = Nothing, Optional showDocuments As Boolean = False, Optional searchText As String = Nothing)
             Dim model As Global.GartaNia.Fundamentals.Model.Nodes.NodeBase = TryCast(parent?.Tag, Global.GartaNia.Fundamentals.Model.Nodes.NodeBase)
-            If model Is Nothing OrElse Provider Is Nothing Then Return
+            If model Is Nothing OrElse (Provider Is Nothing AndAlso childNodes Is Nothing) Then Return
             Dim selected As Global.GartaNia.Fundamentals.Model.Nodes.NodeBase = If(keepSelection, SelectedNodeBase, Nothing)
             parent.Nodes.Clear()
-            For Each child As Global.GartaNia.Fundamentals.Model.Nodes.NodeBase In Global.GartaNia.Fundamentals.Model.Nodes.NodeBase.LoadTreeLevel(Provider, model.Id, model.NodeType, Global.GartaNia.Fundamentals.Enums.NodeType.Unknown, searchText:=If(searchText, ""), showShortCuts:=ShowFileShortCuts, showDocuments:=showDocuments)
+            Dim children As IEnumerable(Of Global.GartaNia.Fundamentals.Model.Nodes.NodeBase) = childNodes
+            If children Is Nothing Then children = Global.GartaNia.Fundamentals.Model.Nodes.NodeBase.LoadTreeLevel(Provider, model.Id, model.NodeType, Global.GartaNia.Fundamentals.Enums.NodeType.Unknown, searchText:=If(searchText, ""), showShortCuts:=ShowFileShortCuts, showDocuments:=showDocuments)
+            For Each child As Global.GartaNia.Fundamentals.Model.Nodes.NodeBase In children
                 Dim childNode As DevComponents.AdvTree.Node = CreateTreeNode(child)
                 parent.Nodes.Add(childNode)
-                Dim wanted As Global.GartaNia.Fundamentals.Model.Nodes.NodeBase = If(nodeToSelect, selected)
-                If wanted IsNot Nothing AndAlso wanted.Id = child.Id AndAlso wanted.NodeType = child.NodeType Then SelectedNode = childNode
+                If selected IsNot Nothing AndAlso selected.Id = child.Id AndAlso selected.NodeType = child.NodeType Then SelectedNode = childNode
             Next
             If expand Then parent.Expand()
         End Sub
@@ -514,8 +518,8 @@ Namespace Global.GartaNia.Client.UI.GartaniaTreeView
     ''' The tree of the organisation (OUs, their folders and files) a location is picked in.
     ''' PathChanged follows every change of the selected node (the path shown above the tree).
     ''' </summary>
-    Public Class OU
-        Inherits DevComponents.AdvTree.AdvTree
+    Partial Public Class OU
+        Inherits FileLocationTreeView
 
         Public Event PathChanged As EventHandler
 

@@ -6,7 +6,7 @@ Namespace Global.GartaNia.Client.ClientObjects
     ''' The functions the current user may use on one object (a file, folder, document, ...):
     ''' every function in the table is granted.
     ''' </summary>
-    Public Class Permission
+    Partial Public Class Permission
         Inherits Global.GartaNia.Fundamentals.Model.Permission.PermissionHashTable
 
         Public Sub New(granted As Global.GartaNia.Fundamentals.Model.Permission.PermissionHashTable)
@@ -27,7 +27,7 @@ Namespace Global.GartaNia.Client
     ''' folders and documents (loaded once per object until reset), the look of the forms, the
     ''' default document type and the modal host of the object forms.
     ''' </summary>
-    Public NotInheritable Class CommonFunctions
+    Partial Public NotInheritable Class CommonFunctions
         Private Sub New()
         End Sub
 
@@ -55,8 +55,11 @@ Namespace Global.GartaNia.Client
         Private Shared ReadOnly _OuPermissions As New Dictionary(Of Integer, ClientObjects.Permission)
         Private Shared ReadOnly _FormFolderPermissions As New Dictionary(Of Integer, ClientObjects.Permission)
 
-        ''' <summary>The functions the current user may use anywhere in GartaNia (loaded once).</summary>
-        Public Shared ReadOnly Property GeneralPermission As ClientObjects.Permission
+        ''' <summary>
+        ''' The functions the current user may use anywhere in GartaNia (loaded once; setting Nothing
+        ''' makes the next read load them anew).
+        ''' </summary>
+        Public Shared Property GeneralPermission As ClientObjects.Permission
             Get
                 SyncLock _SyncRoot
                     If _GeneralPermission Is Nothing Then
@@ -65,6 +68,11 @@ Namespace Global.GartaNia.Client
                     Return _GeneralPermission
                 End SyncLock
             End Get
+            Set(value As ClientObjects.Permission)
+                SyncLock _SyncRoot
+                    _GeneralPermission = value
+                End SyncLock
+            End Set
         End Property
 
         Public Shared Function OuPermission(ouId As Integer) As ClientObjects.Permission

@@ -26,7 +26,7 @@ Namespace DesignerControl
 
         ''' <summary>
         ''' A new draft version of workflow, numbered after its latest version and starting from the
-        ''' latest version's files (an empty sequential workflow when there is none).
+        ''' latest version's files, properties and methods (an empty sequential workflow when there is none).
         ''' </summary>
         Public Shared Function CreateNewVersion(provider As Fundamentals.Model.Provider, workflow As Fundamentals.Model.Workflow.Workflow) As WorkflowVersion
             Dim latest As WorkflowVersion = workflow.LatestVersion
@@ -40,11 +40,21 @@ Namespace DesignerControl
                 version.RulesFile = latest.RulesFile
                 version.CodeBesideFile = latest.CodeBesideFile
                 version.CodeBesidePartialFile = latest.CodeBesidePartialFile
+                ' Copies, marked changed, so that saving the new version stores them under its id
+                ' and leaves the latest version's own properties and methods as they are.
                 For Each [property] As WorkflowVersionProperty In latest.WorkflowVersionProperties
-                    version.WorkflowVersionProperties.Add([property])
+                    Dim copy As WorkflowVersionProperty = WorkflowVersionProperty.Create(provider)
+                    copy.Name = [property].Name
+                    copy.DataType = [property].DataType
+                    copy.IsChanged = True
+                    version.WorkflowVersionProperties.Add(copy)
                 Next
                 For Each method As WorkflowVersionMethod In latest.WorkflowVersionMethods
-                    version.WorkflowVersionMethods.Add(method)
+                    Dim copy As WorkflowVersionMethod = WorkflowVersionMethod.Create(provider)
+                    copy.MethodName = method.MethodName
+                    copy.Body = method.Body
+                    copy.IsChanged = True
+                    version.WorkflowVersionMethods.Add(copy)
                 Next
             End If
             If version.XomlFile Is Nothing OrElse version.XomlFile.Length = 0 Then
@@ -176,12 +186,23 @@ Namespace DesignerControl
         Public Function Toolbox(dock As Boolean) As Control
             Dim list As New ListBox With {.IntegralHeight = False}
             If dock Then list.Dock = DockStyle.Fill
+            Try
+                list.Items.AddRange(ActivityNames())
+            Catch ex As TypeLoadException
+                ' A runtime without the version 1 workflow (System.Workflow) types, as Mono: the
+                ' toolbox stays empty and the xoml is still edited and saved.
+            End Try
+            Return list
+        End Function
+
+        Private Shared Function ActivityNames() As Object()
+            Dim names As New List(Of Object)
             For Each type As Type In GetType(GartaNia.Workflow.ActivitiesV1.ResultDataWrapper).Assembly.GetExportedTypes().Concat(GetType(System.Workflow.Activities.CodeActivity).Assembly.GetExportedTypes())
                 If GetType(System.Workflow.ComponentModel.Activity).IsAssignableFrom(type) AndAlso Not type.IsAbstract Then
-                    list.Items.Add(type.Name)
+                    names.Add(type.Name)
                 End If
             Next
-            Return list
+            Return names.ToArray()
         End Function
 
         ''' <summary>Writes the edited xoml to the version's file in the work folder.</summary>

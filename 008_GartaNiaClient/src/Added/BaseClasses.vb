@@ -50,6 +50,51 @@ Namespace UserInterface.BaseClasses
         <System.Runtime.InteropServices.DllImport("user32.dll")>
         Public Shared Function SetForegroundWindow(hWnd As Integer) As Boolean
         End Function
+
+        ''' <summary>
+        ''' Opens the check-in dialog of the document; a window without one does nothing.
+        ''' </summary>
+        Public Overridable Sub ShowCheckInDialog(document As Fundamentals.Model.Document)
+        End Sub
+
+        ''' <summary>
+        ''' Opens the signing dialog of the document; a window without one does nothing.
+        ''' </summary>
+        Public Overridable Sub ShowSigningFormDialog(document As Fundamentals.Model.Document, apiMessage As String, signingType As SigningEnums.SigningType)
+        End Sub
+
+        ''' <summary>
+        ''' Brings the window's views up to date after a document was checked in.
+        ''' </summary>
+        Public Overridable Sub UpdateAfterCheckIn(document As Fundamentals.Model.Document)
+        End Sub
+
+        ''' <summary>
+        ''' Shows the active version of the item; a window that shows no documents shows nothing.
+        ''' </summary>
+        Public Overridable Function Document_ShowActiveVersion(OUItem As OU.OUItem) As DialogResult
+            Return DialogResult.None
+        End Function
+
+        ''' <summary>
+        ''' Shows the given kind of version of the item; a window that shows no documents shows nothing.
+        ''' </summary>
+        Public Overridable Function Document_ShowSpecVersion(OUItem As OU.OUItem, showDocumentTypeVersion As Fundamentals.Model.DocumentVersion.ShowDocumentTypeVersion, explorer As ExplorerBase) As DialogResult
+            Return DialogResult.None
+        End Function
+
+        ''' <summary>
+        ''' Whether the properties of the selected item may be opened from this window.
+        ''' </summary>
+        Public Overridable Function OpenPropertiesAllowed() As Boolean
+            Return False
+        End Function
+
+        ''' <summary>
+        ''' Reloads the node of the object in the window's tree; a window without a tree has none.
+        ''' </summary>
+        Public Overridable Sub UpdateOuTreeNode(nodeBase As Fundamentals.Model.Nodes.NodeBase)
+        End Sub
     End Class
 
     ''' <summary>
@@ -122,6 +167,13 @@ Namespace UserInterface.BaseClasses
         ''' </summary>
         Public Overridable Sub UpdateExplorerView()
         End Sub
+
+        ''' <summary>True when the focus is in the explorer's document preview; an explorer without a preview has none.</summary>
+        Public Overridable ReadOnly Property FocusIsInDocumentPreview As Boolean
+            Get
+                Return False
+            End Get
+        End Property
 
         Public Overridable Sub FocusGrid()
             Focus()

@@ -1,22 +1,13 @@
 ' The explorers that the main window places, written from their callers in this part.
-Namespace UI.GartaniaTreeView
-
-    ''' <summary>
-    ''' The client's tree view.
-    ''' </summary>
-    Public Class GartaniaTreeView
-        Inherits DevComponents.AdvTree.AdvTree
-    End Class
-
-End Namespace
+' (GartaniaTreeView, the base of the trees, stands in 003: 003/src/Added/008/GartaniaTreeView.008B.vb.)
 
 Namespace UserInterface.Task
 
-    Public Class TaskExplorer
+    Partial Public Class TaskExplorer
         Inherits BaseClasses.ExplorerBase
     End Class
 
-    Public Class NotificationExplorer
+    Partial Public Class NotificationExplorer
         Inherits BaseClasses.ExplorerBase
     End Class
 
@@ -24,11 +15,11 @@ End Namespace
 
 Namespace UserInterface
 
-    Public Class MediaExplorer
+    Partial Public Class MediaExplorer
         Inherits BaseClasses.ExplorerBase
     End Class
 
-    Public Class AgendaExplorer
+    Partial Public Class AgendaExplorer
         Inherits BaseClasses.ExplorerBase
     End Class
 
@@ -36,7 +27,7 @@ End Namespace
 
 Namespace UserInterface.Contact
 
-    Public Class ContactGroupExplorer
+    Partial Public Class ContactGroupExplorer
         Inherits BaseClasses.ExplorerBase
     End Class
 
@@ -44,8 +35,8 @@ End Namespace
 
 Namespace UserInterface.Search
 
-    Public Class SearchResults
-        Inherits BaseClasses.ExplorerBase
+    Partial Public Class SearchResults
+        Inherits BaseClasses.ItemGridExplorer(Of Fundamentals.Model.SearchResult)
     End Class
 
 End Namespace

@@ -9,7 +9,7 @@ Namespace UserInterface.OU
     ''' One row of an explorer: a snapshot of a hierarchy item, node, document or file, taken when
     ''' the explorer lists it. The document and the tree nodes behind the row load on demand.
     ''' </summary>
-    Public Class OUItem
+    Partial Public Class OUItem
 
 #Region "Data"
         Public Property Type As NodeType

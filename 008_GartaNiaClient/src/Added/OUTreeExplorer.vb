@@ -7,7 +7,7 @@ Namespace UserInterface.OU
     ''' <summary>
     ''' Lists the rows (OUItem) of the selected tree node or of a search in a grid.
     ''' </summary>
-    Public Class OUTreeExplorer
+    Partial Public Class OUTreeExplorer
         Inherits BaseClasses.ExplorerBase
 
 #Region "Events"
@@ -18,7 +18,7 @@ Namespace UserInterface.OU
 #End Region
 
 #Region "Controls"
-        Public WithEvents OUTreeExplorerDataGridView As DevComponents.DotNetBar.Controls.DataGridViewX
+        Public WithEvents OUTreeExplorerDataGridView As BaseClasses.ExplorerDataGridView
         Public ReadOnly OUItemListBindingSource As BindingSource
         Public ReadOnly ItemNameDataGridViewTextBoxColumn As DataGridViewTextBoxColumn
         Private ReadOnly ItemTypeDataGridViewTextBoxColumn As DataGridViewTextBoxColumn
@@ -32,7 +32,7 @@ Namespace UserInterface.OU
             OUItemListBindingSource = New BindingSource()
             OUItemListBindingSource.DataSource = OUItemList
 
-            OUTreeExplorerDataGridView = New DevComponents.DotNetBar.Controls.DataGridViewX()
+            OUTreeExplorerDataGridView = New BaseClasses.ExplorerDataGridView()
             OUTreeExplorerDataGridView.Dock = DockStyle.Fill
             OUTreeExplorerDataGridView.AutoGenerateColumns = False
             OUTreeExplorerDataGridView.AllowUserToAddRows = False

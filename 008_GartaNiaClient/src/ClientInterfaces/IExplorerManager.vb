@@ -321,7 +321,7 @@ Namespace ClientInterfaces
         Property TaskList() As GartaNia.Client.UserInterface.Task.TaskExplorer
         Property TaskListTree() As GartaniaTreeView.TaskListTree
         Property TaskPreferences() As GartaNia.Fundamentals.Model.Preferences.TaskUserPreferences
-        Property TemplateExplorer() As TemplateExplorerForm
+        Property TemplateExplorer() As UserInterface.Forms.TemplateExplorerForm
         ReadOnly Property TemplateTree() As GartaniaTreeView.Template
         ReadOnly Property MetaFormsExplorer() As Form
         Sub UpdateABPermission(ByVal RecordId As Integer)

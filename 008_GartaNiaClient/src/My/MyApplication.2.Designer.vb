@@ -82,7 +82,7 @@ Namespace My
                         End Select
 
                         Try
-                            File.SetAttributes(fileItem.FullName, System.IO.FileAttributes.Normal)
+                            System.IO.File.SetAttributes(fileItem.FullName, System.IO.FileAttributes.Normal)
                         Catch
                         End Try
                         Try
@@ -99,7 +99,7 @@ Namespace My
                     End If
                 End If
             Catch ex As Exception
-                Log.LogException.LogFromClient(Provider, ex, True)
+                Fundamentals.Model.Log.LogException.LogFromClient(Provider, ex, True)
             End Try
         End Sub
 
@@ -116,7 +116,7 @@ Namespace My
         End Sub
 
         Private Sub SuicideBackgroundWorker_WorkerCompleted(ByVal sender As Object, args As System.ComponentModel.RunWorkerCompletedEventArgs) Handles SuicideBackgroundWorker.RunWorkerCompleted
-            Dim currentProcess As Diagnostics.Process = Process.GetCurrentProcess()
+            Dim currentProcess As System.Diagnostics.Process = Process.GetCurrentProcess()
             If currentProcess IsNot Nothing Then
                 Track($"Killed: CounterSleepOnShutdown - {CounterSleepOnShutdown}; CounterSleepSuicideBW - {CounterSleepSuicideBW}; IsBackGroundJobRunning - {IsBackGroundJobRunning}")
                 currentProcess.Kill()
@@ -137,7 +137,7 @@ Namespace My
                     ClearPreviewCache()
                     ClearAppDataAddinReadOnly()
                 Catch ex As Exception
-                    Log.LogException.LogFromClient(Provider, ex, False)
+                    Fundamentals.Model.Log.LogException.LogFromClient(Provider, ex, False)
                 End Try
                 Gartania.CacheHelperFunctions.UserCache.UserCache_LoadById(Provider, Provider.UserId) 'reload changed user cached
                 If Provider.IsAdmin Then 'Administrators can have disabled all the issuers while being Admin at least one Issuer must be enabled in each account

@@ -521,7 +521,7 @@ Namespace My
                 ' When the stored statistics compare as FirstVersionBig against this client's
                 ' format, they are returned untouched and only a note is logged.
                 If resultCheckVersion = Fundamentals.Model.PerfomanceTest.Common.ResultCompare.FirstVersionBig Then
-                    Fundamentals.Model.Log.LogException.LogFromClient(provider, GartaNia.Client.Common.Label.GetLabel("@General_ExceptionEnvironmentRefreshComputerInfo") & vbCrLf & String.Format("Current computer {0} ({1}) has obsolete VersionOfGetStatistics - {2}", currentComputerName, Fundamentals.Model.Configuration.ConfigurationEnum.GartaNiaClient.ToString(), Fundamentals.Model.PerfomanceTest.Common.MergedVersion.ToString()), isNecessaryToSave:=False)
+                    Fundamentals.Model.Log.LogException.LogFromClient(provider, GartaNia.Client.Label.GetLabel("@General_ExceptionEnvironmentRefreshComputerInfo") & vbCrLf & String.Format("Current computer {0} ({1}) has obsolete VersionOfGetStatistics - {2}", currentComputerName, Fundamentals.Model.Configuration.ConfigurationEnum.GartaNiaClient.ToString(), Fundamentals.Model.PerfomanceTest.Common.MergedVersion.ToString()), isNecessaryToSave:=False)
                     Return environmentStatistics
                 End If
 
@@ -579,7 +579,7 @@ Namespace My
 
 
             Catch ex As Exception
-                GartaNia.Fundamentals.Model.Log.LogException.LogFromClient(provider, GartaNia.Client.Common.Label.GetLabel("@General_ExceptionEnvironmentRefreshComputerInfo") & vbCrLf & ex.Message & vbCrLf & ex.StackTrace(), isNecessaryToSave:=True)
+                GartaNia.Fundamentals.Model.Log.LogException.LogFromClient(provider, GartaNia.Client.Label.GetLabel("@General_ExceptionEnvironmentRefreshComputerInfo") & vbCrLf & ex.Message & vbCrLf & ex.StackTrace(), isNecessaryToSave:=True)
             End Try
             Return Nothing
         End Function

@@ -72,7 +72,7 @@ Namespace My
             CreateOfflineProvider()
             Setting.Value.LoadNew(Provider, Common.MyApplication.ApplicationUserPreferences)
             GartaNiaExplorer.SettingStart()
-            Common.MyApplication.PermissionStart()
+            PermissionStart()
 
             CheckCreateDirectory(Fundamentals.Functions.IO.Path.GetGartaniaFolder())
             CheckCreateDirectory(Fundamentals.Functions.IO.Path.GartaNiaTemp())
@@ -191,7 +191,7 @@ Namespace My
             _Icon = New NotifyIcon()
 
             ' Set the properties on the notify icon for our application
-            _Icon.Icon = Icon.FromHandle(My.Resources.GartaNia_16x16.GetHicon())
+            _Icon.Icon = System.Drawing.Icon.FromHandle(My.Resources.GartaNia_16x16.GetHicon())
             _Icon.Visible = True
 
 
@@ -266,7 +266,7 @@ Namespace My
 
                 ' FIRST: Login if security mode
                 If SecurityLoginNeeded Then
-                    If IsLogMode() Then LogStartUpInfo("security login...")
+                    If IsLogMode Then LogStartUpInfo("security login...")
                     SecurityLogin()
 
                     MyApplication_Startup_AfterSecurityLogin()
@@ -499,7 +499,7 @@ Namespace My
             For Each C As String In commandLines
                 If String.IsNullOrEmpty(C) = False Then
                     Dim Cm As String = C.Trim()
-                    If String.IsNullOrEmpty(Cm) = False AndAlso File.FileExists(Cm) = True Then
+                    If String.IsNullOrEmpty(Cm) = False AndAlso Fundamentals.Functions.File.FileExists(Cm) = True Then
                         FilePath = C.Trim()
                         Exit For
                     End If
@@ -524,7 +524,7 @@ Namespace My
             Dim LNew As New List(Of String)
             If commandLines IsNot Nothing AndAlso commandLines.Count > 0 Then
                 For Each C As String In commandLines
-                    If File.FileExists(C.Trim()) = False Then
+                    If Fundamentals.Functions.File.FileExists(C.Trim()) = False Then
                         LNew.Add(C)
                     End If
                 Next

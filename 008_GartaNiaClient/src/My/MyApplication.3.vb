@@ -53,7 +53,7 @@ Namespace My
         Public Shared ReadOnly Property ServerVersion As Version
             Get
                 If _ServerVersion Is Nothing Then
-                    Dim sVersion As String = General.Check_ServerFileVersion(GartaNia.Client.Common.MyApplication.Provider)
+                    Dim sVersion As String = Fundamentals.Model.General.Check_ServerFileVersion(GartaNia.Client.Common.MyApplication.Provider)
                     _ServerVersion = New Version(sVersion)
                 End If
                 Return _ServerVersion
@@ -263,7 +263,7 @@ Namespace My
                         End Try
 
                         Try
-                            Diagnostics.Process.Start(
+                            System.Diagnostics.Process.Start(
                                 IO.Path.Combine(
                                     IO.Path.GetDirectoryName(System.Windows.Forms.Application.ExecutablePath), "ClientUpdate.exe"),
                                 String.Format("/source=""{0}""", clientDirectory))
@@ -312,7 +312,7 @@ Namespace My
                 If upgradeDlg.ShowDialog = DialogResult.OK Then
                     StoreGartaNiaVersionIgnoreChecks(serverVersionStr)
                     Try
-                        Diagnostics.Process.Start(
+                        System.Diagnostics.Process.Start(
                         IO.Path.Combine(
                             IO.Path.GetDirectoryName(System.Windows.Forms.Application.ExecutablePath), "ClientUpdate.exe"),
                         String.Format("/source=""{0}""", clientDirectory))

@@ -87,7 +87,7 @@ Namespace My
             Model.Settings.SharedProvider = Provider
 
             If ResetAdminMode Then
-                General.ResetAdminMode(Provider)
+                Fundamentals.Model.General.ResetAdminMode(Provider)
             End If
 
             If IsLogMode Then

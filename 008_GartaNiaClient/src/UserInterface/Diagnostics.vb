@@ -83,7 +83,7 @@ Public Class Diagnostics
         EventsListView.Columns(4).Text = Label.GetLabel("@Diagnostics_LastFound")
         EventsListView.Columns(5).Text = Label.GetLabel("@General_ErrorMessage")
 
-        Me.Text = Label.GetLabel("@General_Diagnostics") & Functions.ApplicationNames.GetFormTitleApplicationName()
+        Me.Text = Label.GetLabel("@General_Diagnostics") & Fundamentals.Functions.ApplicationNames.GetFormTitleApplicationName()
         FirstDiagnosticsTabItem.Text = Label.GetLabel("@Diagnostics_Versions")
         ApplicationsLabel.Text = Label.GetLabel("@Diagnostics_Applications")
         FilesLabel.Text = Label.GetLabel("@Diagnostics_Files")
@@ -148,7 +148,7 @@ Public Class Diagnostics
                 ServicesListView.Items.Add(SetServiceStatus(Fundamentals.Model.Diagnostics.Diagnostics.DiagnosticsSourceType.DocumentStore))
             End If
         Catch exception As Exception
-            Dim mb As New Forms.ExceptionMessage(exception)
+            Dim mb As New Client.Forms.ExceptionMessage(exception)
             mb.ShowDialog()
         Finally
             ' The progress form is ended only if one was created, so a failed load does not trip
@@ -329,7 +329,7 @@ Public Class Diagnostics
             Try
                 _Diagnostics.ToXmlDocument().Save(Dialog.FileName)
             Catch exception As Exception
-                Dim mb As New Forms.ExceptionMessage(exception)
+                Dim mb As New Client.Forms.ExceptionMessage(exception)
                 mb.ShowDialog()
             Finally
                 ' Ends the progress display whether or not the save succeeded.

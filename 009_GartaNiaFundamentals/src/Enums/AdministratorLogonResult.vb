@@ -10,5 +10,9 @@ Public Enum AdministratorLogonResult As Integer
     PasswordNotSet = 4
     ' Further members that callers use, numbered after the last value in order of first use.
     Admin = 5
+    ' Further members that callers use, numbered after the last value in order of first use.
+    AdministratorPasswordNotSet = 6
+    WrongAdminPassword = 7
+    AdministratorPasswordSet = 8
 End Enum
 End Namespace

@@ -7,5 +7,11 @@ Public Enum ApplicationTypeWork
 
     OnLine = 0
     OffLine = 1
+    ' Further members that callers use, numbered after the last value in order of first use.
+    GartaniaClient = 2
+    WebAddin = 3
+    DesktopClient = 4
+    WorkOffline = 5
+    Portable = 6
 End Enum
 End Namespace

@@ -7,5 +7,8 @@ Public Enum CallerSource
     WinService = 2
     WebService = 3
     UserInterface = 4
+    ' Further members that callers use, numbered after the last value in order of first use.
+    GUI = 5
+    User = 6
 End Enum
 End Namespace

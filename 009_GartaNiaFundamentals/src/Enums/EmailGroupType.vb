@@ -9,5 +9,9 @@ Public Enum EmailGroupType
     Recipient = 2
     SentDate = 3
     SentDateConversations = 4
+    ' Further members that callers use, numbered after the last value in order of first use.
+    NotJounalizedDailyMail = 5
+    EmailConversation = 6
+    None = 7
 End Enum
 End Namespace

@@ -528,6 +528,410 @@ Namespace Enums
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")> SeeMeeting = 78100
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")> REVOLVINGMETAFORM_FIELD_SEE = 78200
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")> REVOLVINGMETAFORM_FIELD_EDIT = 78201
+        ' Further members that the Office add-in (014) uses, numbered after the last block.
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")> PublishAndRequestSigning = 78300
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")> E_CreateEditRoleTypeSigning = 78301
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")> AllowEverybody = 78302
+        ' Further members that callers use, numbered after the last value in order of first use.
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        MetaModules = 78303
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ImportMeta = 78304
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        CreateMeta = 78305
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        SetupAllFunctions = 78306
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        Metadesigner = 78307
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        SetupTemplates = 78308
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ADiskManagement = 78309
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        GeneralLogViewer = 78310
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ModuleLogViewer = 78311
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        PermissionLogViewer = 78312
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ViewSynonyms = 78313
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ActiveUsers = 78314
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ManageMetaFormChangeRules = 78315
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ActiveDirectorySync = 78316
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        FreeTextSearchTemplatesConfigManager = 78317
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        Archive = 78318
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ManageDatabaseConnectionsAccess = 78319
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ManageReport = 78320
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        CurrencyManagement = 78321
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ManageModulesAccess = 78322
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ManageWebHooks = 78323
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        CreateLabels = 78324
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        Diagnostics = 78325
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        MenuBuilder = 78326
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        EditNoiseTable = 78327
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ActionCenter = 78328
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ContextMenuEditorAccess = 78329
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ExplorerView = 78330
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        FileViewProperty = 78331
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        DocumentViewProperty = 78332
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        FileFolderViewProperty = 78333
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ReadOU = 78334
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ArchiveCabinetViewProperty = 78335
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        PORTAL_CHANGE_SHARE_FILE = 78336
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        HAVE_VIEW_LOG_PERMISSION = 78337
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        Have_Show_Performance_Permission = 78338
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        Display_DocRevisions = 78339
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ViewDocumentHistory = 78340
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        CreateFolder = 78341
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        DocumentShow = 78343
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ViewOuAfc = 78344
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        CreateAutomaticFile = 78345
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ViewOuFolderAfc = 78346
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ContactTypeView = 78347
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ContactView = 78348
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        CreateDocument = 78349
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ViewTemplate = 78350
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        FileAccess = 78351
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        FileFolderAccess = 78352
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        OUFolderAccess = 78353
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        OUAccess = 78354
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        FormFolderAccess = 78355
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        AgendaAccess = 78356
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        AB_Contact_Edit = 78357
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        AB_Contact_ChangeRD = 78358
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        AB_General_RefData_Edit = 78359
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ABvViewPrivateFields = 78360
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        MailListFailedMessages = 78361
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        EDIT_AGENDA_ADMIN_SETTINGS = 78362
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ADD_ADHOC_AGENDA_ITEM = 78363
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        CREATE_AGENDAITEM = 78364
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        CREATE_MEETING = 78365
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        DELETE_DOCUMENT = 78366
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        DELETE_MY_DOCUMENT = 78367
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        DocumentList = 78368
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        LockStatus = 78369
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        File_ShowFile = 78370
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        LocateTreeViewFile = 78371
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ShowPropertiesDocument = 78372
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        LocateTreeViewDocument = 78373
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        DocumentSendBySignRequest = 78374
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        EDIT_ORGANIZATON_UNIT = 78375
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        GENERAL_SYSTEM_LOG = 78376
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        VIEW_OUS_LOG = 78377
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        EDIT_ORGANIZATION_SUBFOLDERS = 78378
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ADD_SUBFOLDER_TO_FILEFOLDER = 78379
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        VIEW_FILE_FOLDERS_LOG = 78380
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        VIEW_FILES_LOG = 78381
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        EDIT_FILES = 78382
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        VIEW_DOCUMENTS_LOG = 78383
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        EDIT_OWNS = 78384
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        DocumentDocumentCheckOut = 78385
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        DocumentVersions = 78386
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        DocumentDocumentSigningRequest = 78387
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        DocumentHistoryLog = 78388
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ExplorerViewLogAll = 78389
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        DocumentExport = 78390
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ExplorerRestoreOwn = 78391
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ExplorerRestoreAll = 78392
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        UploadDocument = 78393
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ExplorerTakeDelayedPublicDocument = 78394
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ApplicationOtherPublishOneDrive = 78395
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ExplorerDeletePermanentlyAll = 78396
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ExplorerDeletePermanentlyOwn = 78397
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        LoadAgenda = 78398
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        CheckOut = 78399
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        CheckIn = 78400
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        DeleteEmptyForm = 78401
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        DeleteFileFolder = 78402
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        DeleteEmptyFormFolder = 78403
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        DeletePublicFolder = 78404
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        DeleteFree = 78405
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        PACCheckin = 78406
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        DocumentListVersionsViewAll = 78407
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        DocumentFeatureSharing = 78408
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        CloudServicesDocumentSendToOneDrive = 78409
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ExternalPublication = 78410
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        SigningRequestSigning = 78411
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        RecycleBinRestorePermanently = 78412
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        RecycleBinManageOwn = 78413
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        RecycleBinDeletePermanently = 78414
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        RecycleBinManageDeletePermanentlyOwn = 78415
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ShowPropertiesOUAdministrationMode = 78416
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ShowPropertiesOUFolderAdministrationMode = 78417
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ShowPropertiesDocumentAdministrationMode = 78418
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ShowPropertiesShowPreviewFileAdministrationMode = 78419
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ShowPropertiesFileFolderAdministrationMode = 78420
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ShowPropertiesWorkflowFormFolderAdministrationMode = 78421
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ShowPropertiesOfWorkflowFormAdministrationMode = 78422
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ShowLogChangesofAllItems = 78423
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        UserCanViewLogChangesofItem = 78424
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        UserCanMoveItem = 78425
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        EmptyPersoanalRecyclebin = 78426
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        EmptyRecycleBin = 78427
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ReportRun = 78428
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        Function_ApplicationView = 78429
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        Function_ShowActiveVersion = 78430
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        Function_DocumentEditUnpublished = 78431
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        General_Options_Editprofileimage = 78432
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ViewDocumentInfo = 78433
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        DocumentEditActiveVersion = 78434
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        DocumentReadActiveVersion = 78435
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        DocumentEditAnyVersion = 78436
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        JournalCreateItem = 78437
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        JournalDeleteItem = 78438
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        JournalEditItem = 78439
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        AddSectionAtAnyLevel = 78441
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        EMPTY_RECYCLE_BIN_ADMINISTRATION_AND_USER_ONLY = 78442
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        EMPTY_RECYCLE_BIN_ADMINISTRATION = 78443
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ShortcutManage = 78444
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        PublishDocument = 78445
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        CT_PublishSite_A = 78446
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        CT_PublishSite_AD_Element = 78447
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        CT_PublishSite_A_Element_S = 78448
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        FileSystemEditOuItemProperties = 78449
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        FileSystemEditOuFolderProperties = 78450
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        FileSystemEditDocumentProperties = 78451
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        FileSystemEditFileProperties = 78452
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        FileSystemEditFileFolderProperties = 78453
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        FileSystemEditFormFolderProperties = 78454
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        FileSystemEditFormSubFolderProperties = 78455
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ClientApplicationFunctions_UseCustomExplorerView = 78456
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        idshowserverfeaturesad = 78457
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        OU_File_Create_From_Existing = 78458
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        OU_File_File_Move_From_OtherFolder = 78459
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        OU_File_Folder_Create = 78460
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        OU_File_FormFolder_Create = 78461
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        OU_File_Document_Create = 78462
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        OU_AddressBook_ManageResponsible = 78463
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        OU_OU_Create = 78464
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        OU_File_File_Create = 78466
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        OU_Allow_Formfolder_Sign = 78467
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        OpenProjectProperties = 78468
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        DeleteAll = 78469
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        RestoreAll = 78470
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        PermDeleteAll = 78471
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        RestoreOwnerOwn = 78472
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        PermDeleteShortcutAll = 78473
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        MetaFormsCreate = 78474
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        User = 78475
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        AdvancedAddressBook = 78476
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        LoadContact = 78477
+        ' Further members that callers use, numbered after the last value in order of first use.
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        DocumentCopyAndPaste = 78478
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        MailList = 78479
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ViewFile = 78480
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        JournalFunction_IsJournalUsed = 78481
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        AddressBookFunction_IsAddressBookUsed = 78482
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ModuleExternalPublishing_IsModuleExternalPublishingAllowed = 78483
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ModuleExternalPublishing_NewDocumentUploadPermitted = 78484
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        SystemFunction_IsAdmin = 78485
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        EditEmailsAndPhoneNumbers = 78486
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        DefaultDocumentFlowEmployee = 78487
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ManageableRightsChangePassword = 78488
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ABManageAllContacts = 78489
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ABDeleteContact = 78490
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ABMergeContact = 78491
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        NewLetterMailingList = 78492
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        DeleteLetterMailingList = 78493
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        ABDeleteGroupFromDB = 78494
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        AB_Edit = 78495
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        SeePermissions = 78496
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        AB_EditPermission = 78497
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        AB_DisableContact = 78498
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        AB_EnableContact = 78499
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        AB_RemoveContact = 78500
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        AddressBook_RemoveContact = 78501
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        AB_Group_Create = 78502
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        AB_Group_Delete = 78503
+        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
+        AB_User_Create = 78504
     End Enum
 
 End Namespace

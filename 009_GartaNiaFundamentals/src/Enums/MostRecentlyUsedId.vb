@@ -49,5 +49,13 @@ Public Enum MostRecentlyUsedId
     MailsImportlocation = 200000005
     Search = 200000006
     WebApplicationParameter = 200000007
+    ' Further members that callers use, numbered after the last value in order of first use.
+    SearchPhraseTitle = 200000008
+    SearchPhrase = 200000009
+    UserMenu = 200000010
+    DocumentTracking = 200000011
+    Undefined = 200000012
+    SearchOptionsTitle = 200000013
+    SearchFreeTextInTextFields = 200000014
 End Enum
 End Namespace

@@ -33,5 +33,8 @@ Public Enum NodeKind
 	DraggingDummy = 20
 	Folder = 21
 	Shortcut = 22
+    ' Further members that callers use, numbered after the last value in order of first use.
+    Managed = 23
+    Normal = 24
 End Enum
 End Namespace

@@ -22,5 +22,9 @@ Public Enum OfflineState
 	OfflineUnuploadedUnsynced = 14
 	OfflineUploaded = 15
 	Undefined = 16
+    ' Further members that callers use, numbered after the last value in order of first use.
+    Source = 17
+    ' Further members that callers use, numbered after the last value in order of first use.
+    Online = 18
 End Enum
 End Namespace

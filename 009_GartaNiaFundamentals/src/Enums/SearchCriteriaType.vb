@@ -15,5 +15,21 @@ Public Enum SearchCriteriaType
     ' Further members that callers use, numbered after the last value in order of first use.
     Email = 8
     None = 9
+    ' Further members that callers use, numbered after the last value in order of first use.
+    ContactFilterCriteria = 10
+    ProjectFilterCriteria = 11
+    PublicationFilterCriteria = 12
+    JournalFilterCriteria = 13
+    RequestFilterCriteria = 14
+    DocumentType = 15
+    Document = 16
+    File = 17
+    All = 18
+    Files = 19
+    Documents = 20
+    FileFolders = 21
+    OrganisationUnitFolders = 22
+    FileSearch = 23
+    DocumentSearch = 24
 End Enum
 End Namespace

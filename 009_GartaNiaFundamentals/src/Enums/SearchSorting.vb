@@ -13,5 +13,26 @@ Public Enum SearchSorting
 	LastEditedBy_Desc = 7
 	LastEdited_Asc = 8
 	Size_Asc = 9
+    ' Further members that callers use, numbered after the last value in order of first use.
+    CreatedAscending = 10
+    CreatedDescending = 11
+    ModifiedAscending = 12
+    ModifiedDescending = 13
+    TitleAscending = 14
+    TitleDescending = 15
+    NumberAscending = 16
+    NumberDescending = 17
+    Score = 18
+    None = 19
+    Text_Ascending = 20
+    Relevance_Descending = 21
+    CreationDate_Ascending = 22
+    CreationDate_Descending = 23
+    DocumentDate_Descending = 24
+    ModificationDate_Ascending = 25
+    ModificationDate_Descending = 26
+    Text_Descending = 27
+    Relevance_Ascending = 28
+    SearchSortingList = 29
 End Enum
 End Namespace

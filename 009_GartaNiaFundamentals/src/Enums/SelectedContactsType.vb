@@ -7,5 +7,9 @@ Public Enum SelectedContactsType
 	OnlyDisabled = 0
 	OnlyEnabled
 	Mixed
+    ' Further members that callers use, numbered after the last value in order of first use.
+    OnlyContactsDisabled = 3
+    OnlyContactsEnabled = 4
+    OnlyUsers = 5
 End Enum
 End Namespace

@@ -8,5 +8,7 @@ Public Enum SortMode
 	Undefined = NotUse
 	Asc
 	Desc
+    ' Further members that callers use, numbered after the last value in order of first use.
+    Ascending = 3
 End Enum
 End Namespace

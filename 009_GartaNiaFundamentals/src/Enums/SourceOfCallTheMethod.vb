@@ -9,5 +9,11 @@ Public Enum SourceOfCallTheMethod
 	OrganizationButtonItem_Click = 3
 	Action_AfterExectute = 4
 	OUTree_GotFocus = 5
+    ' Further members that callers use, numbered after the last value in order of first use.
+    GartaNiaExplorerForm_GridVersions_SelectionChanged = 6
+    RibbonTabChanged = 7
+    Ribbon = 8
+    OrganizationButtonClick = 9
+    TreeNodeSelect = 10
 End Enum
 End Namespace

@@ -3,6 +3,7 @@ Namespace Enums
 ''' NotInUse = -1 makes Syncrhonize 0, the unset default.
 ''' </summary>
 Public Enum SyncronizeAction
+	Undefined = -1 ' another name of NotInUse
 	NotInUse = -1
 	Syncrhonize
 	UpdateOffline
@@ -11,5 +12,6 @@ Public Enum SyncronizeAction
 	MarkOffline
 	UnmarkOffline
 	SyncrhonizeOffline
+	SyncDocumentStore
 End Enum
 End Namespace

@@ -6,5 +6,7 @@ Public Enum UserDefinedMenuStyle
 	ContextMenu = 0
 	PropertiesMenu = 1
 	RibbonMenu = 2
+    ' Further members that callers use, numbered after the last value in order of first use.
+    ButtonItem = 3
 End Enum
 End Namespace

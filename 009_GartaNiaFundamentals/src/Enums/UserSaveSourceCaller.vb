@@ -33,5 +33,11 @@ Public Enum UserSaveSourceCaller
 	WorkfrlowStudio = 26
 	DNWE_ActivateUserAccount = 28
 	EntraIdService = 29
+    ' Further members that callers use, numbered after the last value in order of first use.
+    GuiSource = 30
+    AdjustingNode = 31
+    CallFromCheckLanguage_AskUser = 32
+    CallFromCheckLanguage_AskUserRevert = 33
+    CallFromCheckLanguage_UpdateUserLanguage = 34
 End Enum
 End Namespace

@@ -7,5 +7,8 @@ Public Enum UserType
 	Web = 1
     ' Further members that callers use, numbered after the last value in order of first use.
     Anonymous = 2
+    ' Further members that callers use, numbered after the last value in order of first use.
+    Local = 3
+    Admin = 4
 End Enum
 End Namespace

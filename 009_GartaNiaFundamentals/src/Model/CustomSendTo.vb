@@ -19,6 +19,10 @@ Public Class CustomSendTo
         Shortcut = 0
         Document = 1
         LastItem = 99
+        ' Further members that callers use, numbered after the last value in order of first use.
+        LiveProjectWorkplace = 100
+        Mailto = 101
+        Folder = 102
     End Enum
 
     ''' <summary>

@@ -1373,6 +1373,14 @@ Namespace Model
 			IsSound
 			IsMindMaple
 			IsOneNote
+			' Further groups that the Office add-in (014) asks about: the Office Open XML formats and
+			' the older editable Office formats.
+			OpenXML
+			BasicEditableTypes
+		    ' Further members that callers use, numbered after the last value in order of first use.
+		    OfficeOpenXml = 24
+		    Excel2007 = 25
+		    Powerpoint2007 = 26
 		End Enum
 
 		Private Shared _ExtensionsGroupDict As New Dictionary(Of ExtensionGroup, List(Of String))
@@ -1419,6 +1427,8 @@ Namespace Model
 			_ExtensionsGroupDict.Add(ExtensionGroup.IsVideo, New List(Of String)({".3g2", ".3gp", ".asf", ".asx", ".avi", ".flv", ".mov", ".mp4", ".mpg", ".rm", ".swf", ".vob", ".wmv"}))
 			_ExtensionsGroupDict.Add(ExtensionGroup.IsSound, New List(Of String)({".mp3", ".m4a"}))
 			_ExtensionsGroupDict.Add(ExtensionGroup.IsMindMaple, New List(Of String)({".emm", ".emmt"}))
+			_ExtensionsGroupDict.Add(ExtensionGroup.OpenXML, New List(Of String)({".docx", ".docm", ".dotx", ".dotm", ".xlsx", ".xlsm", ".xltx", ".pptx", ".pptm"}))
+			_ExtensionsGroupDict.Add(ExtensionGroup.BasicEditableTypes, New List(Of String)({".doc", ".dot", ".rtf", ".xls", ".ppt", ".pps"}))
 		End Sub
 
 		''' <summary>

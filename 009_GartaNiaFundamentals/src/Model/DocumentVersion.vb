@@ -1378,6 +1378,13 @@ Public Class DocumentVersion
    Public Enum ShowDocumentTypeVersion As Integer
       ShowLastDraft = 1
       ShowLastPublish = 2
+       ' Further members that callers use, numbered after the last value in order of first use.
+       NotForShortcutOnly = 3
+       AllByPermission = 4
+       Major = 5
+       Minor = 6
+       Published = 7
+       Draft = 8
    End Enum
 
    ''' <summary>

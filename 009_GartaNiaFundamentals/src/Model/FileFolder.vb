@@ -33,6 +33,25 @@ Namespace Model
             Appointments = 7
             ' A folder of a case file; the move dialogs do not offer it as a target.
             File = 8
+            ' Further members that callers use, numbered after the last value in order of first use.
+            MediaFolder = 9
+            SearchRootFolder = 10
+            DraftFolder = 11
+            SearchFolder = 12
+            EmailFolder = 13
+            TrashBasket = 14
+            None = 15
+            Folder = 16
+            Agenda = 17
+            Mail = 18
+            ' Further members that callers use, numbered after the last value in order of first use.
+            SharedSaveBox = 19
+            ProjectBasket = 20
+            EmailGroup = 21
+            MediaItem = 22
+            RecycleBin = 23
+            Normal = 24
+            MailArchive = 25
         End Enum
 
         Public Shared UploadedDocumentsSystemFolderName As String = "Uploaded documents"

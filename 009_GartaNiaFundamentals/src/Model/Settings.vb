@@ -11,7 +11,7 @@ Namespace Model
     ''' Each instance builds a folder, section and group tree of the settings its license allows.
     ''' Setting objects and values are cached in shared state common to all instances and threads.
     ''' </summary>
-    Public Class Settings
+    Partial Public Class Settings
         Inherits GartaNiaObject
 
 #Region "Concurency"

@@ -16,6 +16,8 @@ Namespace Model
             ''' </summary>
             LoadFile = Enums.TableId.File
             LoadDocument = Enums.TableId.Document
+            ' Further members that callers use, numbered after the last value in order of first use.
+            OnlyDefaultOrShared = 3
         End Enum
         Friend Sub New(provider As Provider)
             MyBase.New(provider)

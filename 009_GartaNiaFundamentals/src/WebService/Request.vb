@@ -5,7 +5,7 @@ Imports System.Collections.Specialized
 
 Namespace WebService
 
-	Public Class ServerException
+	Partial Public Class ServerException
 		Inherits Exception
 
 		Dim _serverException As Objects.ExceptionObject

@@ -10,7 +10,7 @@ Namespace Global.GartaNia.Client.UserInterface.Forms
     ''' Puts the shortcut of a hot key action (the user's preference, else the administrator's
     ''' setting, else the action's default) on a button.
     ''' </summary>
-    Public NotInheritable Class HotKeysManager
+    Partial Public NotInheritable Class HotKeysManager
         Private Sub New()
         End Sub
 

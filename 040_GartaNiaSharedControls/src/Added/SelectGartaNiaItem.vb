@@ -99,7 +99,7 @@ Namespace Global.GartaNia.Client.UserInterface.Dialogs
     ''' Prompts for a GartaNia item in the browse tree. Each prompt accepts the node types its name
     ''' says and returns the chosen node, or Nothing when cancelled; the given node is the start.
     ''' </summary>
-    Public NotInheritable Class SelectGartaNiaItem
+    Partial Public NotInheritable Class SelectGartaNiaItem
         Private Sub New()
         End Sub
 

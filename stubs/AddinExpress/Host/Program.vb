@@ -1,18 +1,20 @@
-' The example that plays Outlook's part for the GartaNia add-in (the host program itself is not
-' rebuilt; this is its plain stand-in). Like the add-in framework when Outlook loads the add-in, it
-' makes the AddinModule and connects it to the Outlook stand-in's Application, loads its ribbons,
-' then makes an e-mail, selects and opens it, asks the ribbon buttons for their properties (which
-' raises PropertyChanging), clicks the buttons named on the command line (by caption or id), sends an
-' e-mail and shuts the add-in down, printing what the add-in did at each step. Messages the add-in
-' posts to itself are handed on between the steps.
+' The example that plays Outlook's (or Word's) part for the GartaNia add-in (the host programs
+' themselves are not rebuilt; this is their plain stand-in). Like the add-in framework when Outlook
+' loads the add-in, it makes the AddinModule and connects it to the Outlook stand-in's Application,
+' loads its ribbons, then makes an e-mail, selects and opens it, asks the ribbon buttons for their
+' properties (which raises PropertyChanging), clicks the buttons named on the command line (by caption
+' or id), sends an e-mail and shuts the add-in down, printing what the add-in did at each step. With
+' --word it plays Word instead: a new document, the ribbon, the clicks and the task panes the add-in
+' has Word show. Messages the add-in posts to itself are handed on between the steps.
 '
-'   xvfb-run -a mono AddinHost.exe ["Save in GartaNia" ...]
+'   xvfb-run -a mono AddinHost.exe [--word] ["Save in GartaNia" ...]
 Module Program
 
     Private ReadOnly ExplorerRibbonId As String = "Microsoft.Outlook.Explorer"
     Private ReadOnly ReadMailRibbonId As String = "Microsoft.Outlook.Mail.Read"
 
     Function Main(ByVal args As String()) As Integer
+        If args.Length > 0 AndAlso args(0) = "--word" Then Return RunWord(args.Skip(1).ToArray())
         Dim outlookApp As New Outlook.ApplicationClass()
 
         ' The framework makes the module when Outlook loads the add-in by its ProgId.
@@ -22,6 +24,7 @@ Module Program
         addin.Connect(outlookApp, ADXOfficeHostApp.ohaOutlook)
         Console.WriteLine("AddinInitialize raised; host type " & addin.HostType.ToString())
         Pump(addin)
+        PrintState(addin)
 
         Dim ribbonXml As String = addin.LoadRibbon(ExplorerRibbonId)
         Console.WriteLine("Ribbon " & ExplorerRibbonId & ": " & If(ribbonXml Is Nothing, 0, ribbonXml.Length) & " characters of ribbon XML")
@@ -76,6 +79,43 @@ Module Program
         Console.WriteLine("Outlook quit")
         Return 0
     End Function
+
+    ''' <summary>Word: a new document, the add-in's ribbon and the buttons named in args clicked, then the task panes shown.</summary>
+    Private Function RunWord(ByVal args As String()) As Integer
+        Dim wordApp As New Word.ApplicationClass()
+        Dim document As Word.Document = wordApp.Documents.Add()
+        Dim addin As New GartaNia.Client.OutlookComAddIn.AddinModule()
+        Console.WriteLine("Add-in: " & addin.AddinName & " (" & addin.Description & ")")
+        addin.Connect(wordApp, ADXOfficeHostApp.ohaWord)
+        Console.WriteLine("AddinInitialize raised; host type " & addin.HostType.ToString())
+        Pump(addin)
+        PrintState(addin)
+        Dim ribbonXml As String = addin.LoadRibbon("Microsoft.Word.Document")
+        Console.WriteLine("Ribbon Microsoft.Word.Document: " & If(ribbonXml Is Nothing, 0, ribbonXml.Length) & " characters of ribbon XML")
+        Pump(addin)
+        PrintButtons(addin, document)
+        For Each name As String In args
+            Dim buttons As List(Of ADXRibbonButton) = FindComponents(Of ADXRibbonButton)(addin).Where(Function(b) b.Caption = name OrElse b.Id = name).ToList()
+            Dim clicked As Boolean = buttons.Any(Function(b) b.PerformClick(document))
+            Console.WriteLine("Click """ & name & """: " & If(buttons.Count = 0, "no such button", If(clicked, "OnClick raised", "the button is hidden or disabled")))
+            Pump(addin)
+            PrintButtons(addin, document)
+        Next
+        For Each manager As AddinExpress.WD.ADXWordTaskPanesManager In FindComponents(Of AddinExpress.WD.ADXWordTaskPanesManager)(addin)
+            For Each item As AddinExpress.WD.ADXWordTaskPanesCollectionItem In manager.Items
+                Console.WriteLine("Task pane " & item.TaskPaneClassName & ": " & If(item.CurrentTaskPaneInstance Is Nothing, "not shown", "shown"))
+            Next
+        Next
+        addin.Disconnect()
+        Console.WriteLine("AddinBeginShutdown raised")
+        Return 0
+    End Function
+
+    ''' <summary>The add-in's load error, as its error button reports it (none when it loaded).</summary>
+    Private Sub PrintState(ByVal addin As GartaNia.Client.OutlookComAddIn.AddinModule)
+        Dim loadError As Exception = addin.InteropInstance.[Error]
+        Console.WriteLine("Add-in load error: " & If(loadError Is Nothing, "none", loadError.Message))
+    End Sub
 
     ''' <summary>The module's components of one kind, as the designer put them in its container.</summary>
     Private Function FindComponents(Of T)(ByVal addin As ADXAddinModule) As List(Of T)

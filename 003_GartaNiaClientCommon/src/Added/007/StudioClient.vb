@@ -69,7 +69,7 @@ Namespace Global.GartaNia.Client
 
     Partial Public Class Label
         ''' <summary>The client's label set (LoadLabels fills it); the program puts it into Fundamentals.Label.Label.</summary>
-        Public Shared Property LabelClient As Global.GartaNia.ILabel
+        Public Shared Property LabelClient As Global.GartaNia.Fundamentals.Objects.LabelHashTable
 
         ''' <summary>
         ''' Loads the label set: from the label file labelFilePath (a labels XML element) when given and
@@ -119,7 +119,7 @@ Namespace Global.GartaNia.Client
     ''' account) is loaded through a provider made with these credentials; without one the form stays.
     ''' After OK, User and PasswordText hold the logged user and the password typed.
     ''' </summary>
-    Public Class LoginForm
+    Partial Public Class LoginForm
         Inherits System.Windows.Forms.Form
 
         Private ReadOnly _AccountTextBox As New System.Windows.Forms.TextBox() With {.Dock = System.Windows.Forms.DockStyle.Top}
@@ -200,7 +200,7 @@ Namespace Global.GartaNia.Client
 
     Namespace UserInterface.Forms.StartUpCheck
         ''' <summary>The start check of the program; the studio makes it at start (008 runs CheckClient on it).</summary>
-        Public Class CheckApplication
+        Partial Public Class CheckApplication
             Public Sub New()
             End Sub
         End Class

@@ -67,5 +67,11 @@ Namespace Fundamentals.Enums
         Annotated = AgendaAnnotatedDocument
         AgendaItem = 55
         DotxDocument = 56
+        ' Further members that callers use, numbered after the last value in order of first use.
+        TextMergeTemplate = 57
+        Spreadsheet = 58
+        OneNote = 59
+        AGENDA_DECISION = 60
+        ExternalDocumentMirroring = 61
     End Enum
 End Namespace

@@ -1798,6 +1798,8 @@ Namespace Fundamentals.Enums
         document_16_orange = 10514
         document_16_new = 10515
         document_16_version_orange = 10516
+        ' Further members that callers use, numbered after the last value in order of first use.
+        Icon_420_File_Document16 = 10517
     End Enum
 
 End Namespace

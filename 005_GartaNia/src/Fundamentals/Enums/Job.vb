@@ -7198,5 +7198,11 @@ Public Enum Job
     Role_Delete = Role_Model_Delete
     Role_LoadAllAdministrativeRoles = Role_Model_LoadAllAdministrativeRoles
     SmsConfirmationLoadByPinAndAccount = SmsConfirmation_LoadByPinAndAccount
+    ' Further members that callers use, numbered after the last value in order of first use.
+    OpenCommonReport = 10725313
+    RetryFailedShipment = 10725314
+    CreateNewTemplateDocument = 10725315
+    RegisterDocumentToFileFromGallery = 10725316
+    RetrieveReceipt = 10725317
 End Enum
 End Namespace

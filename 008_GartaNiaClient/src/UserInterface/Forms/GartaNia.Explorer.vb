@@ -75,7 +75,7 @@ Partial Public Class GartaNiaExplorer
                         ''End F4254
 
                         ''Begin F4293
-                        If item.FolderType = FileFolder.FolderTypes.SharedSaveBox Then
+                        If item.FolderType = Fundamentals.Model.FileFolder.FolderTypes.SharedSaveBox Then
                             Return DialogResult.Cancel
                         End If
                         ''End F4293
@@ -127,7 +127,7 @@ Partial Public Class GartaNiaExplorer
                             ''End F4254
 
                             ''Begin F4293
-                            If item.FolderType = FileFolder.FolderTypes.SharedSaveBox Then
+                            If item.FolderType = Fundamentals.Model.FileFolder.FolderTypes.SharedSaveBox Then
                                 Return DialogResult.Cancel
                             End If
                             ''End F4293
@@ -236,11 +236,11 @@ Partial Public Class GartaNiaExplorer
 
         Else
 
-            Dim objSelectedFiles As GartaNiaObjectList(Of File) = GetSelectedFiles()
+            Dim objSelectedFiles As GartaNiaObjectList(Of Fundamentals.Model.File) = GetSelectedFiles()
             If objSelectedFiles Is Nothing OrElse Not objSelectedFiles.Count = 1 Then
                 Return DialogResult.Cancel
             End If
-            Dim objFile As File = objSelectedFiles(0)
+            Dim objFile As Fundamentals.Model.File = objSelectedFiles(0)
 
             If FilePermission(objFile.Id).HasPermission([Function].PORTAL_CHANGE_SHARE_FILE) Then
                 Dim objAction As New FileAction()

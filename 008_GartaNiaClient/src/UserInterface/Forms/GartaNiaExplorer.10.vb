@@ -142,7 +142,7 @@ Partial Public Class GartaNiaExplorer
                         ' current explorer or the start page. The exit below runs anyway, so no
                         ' later handling sees the key.
                         Dim canSearch As Boolean = True
-                        If GartaNia.Client.Common.MyApplication.ExplorerManager.CurrentExplorer IsNot Nothing AndAlso GartaNia.Client.Common.MyApplication.ExplorerManager.CurrentExplorer.FocusIsInDocumentPreview Then
+                        If My.MyApplication.ExplorerManager.CurrentExplorer IsNot Nothing AndAlso My.MyApplication.ExplorerManager.CurrentExplorer.FocusIsInDocumentPreview Then
                             canSearch = False
                         ElseIf Me.StartUpPage IsNot Nothing AndAlso Me.StartUpPage.FocusIsInDocumentPreview Then
                             canSearch = False
@@ -178,9 +178,9 @@ Partial Public Class GartaNiaExplorer
                                 ElseIf deletedDoc.ParentTypeId = CInt(NodeType.MailFolders) Then
                                     ' Deleted Documet Restored into Document. Just File Should be refreshed.
                                     Dim doc As Nodes.Document = Nodes.Document.Create(Document.LoadById(GartaNia.Client.Common.MyApplication.Provider, deletedDoc.ParentId, False, False, False, False, False, False, False))
-                                    GartaNia.Client.Common.MyApplication.ExplorerManager.OUTreeExplorer.RefreshItem(doc.Id, doc.NodeType, False)
-                                    GartaNia.Client.Common.MyApplication.ExplorerManager.OUTreeExplorer.ExploreAttachments(doc, True, True)
-                                    GartaNia.Client.Common.MyApplication.ExplorerManager.OUTreeExplorer.Focus()
+                                    My.MyApplication.ExplorerManager.OUTreeExplorer.RefreshItem(doc.Id, doc.NodeType, False)
+                                    My.MyApplication.ExplorerManager.OUTreeExplorer.ExploreAttachments(doc, True, True)
+                                    My.MyApplication.ExplorerManager.OUTreeExplorer.Focus()
                                 End If
                             End If
                         End While
@@ -218,8 +218,8 @@ Partial Public Class GartaNiaExplorer
                         ' explorer has focus. Otherwise the search-in dialog opens unless the
                         ' start page's recent file list is active. The key is never marked handled
                         ' here.
-                        If Not GartaNia.Client.Common.MyApplication.ExplorerManager.ContactGroupExplorer Is Nothing AndAlso GartaNia.Client.Common.MyApplication.ExplorerManager.ContactGroupExplorer.Visible Then
-                            If GartaNia.Client.Common.MyApplication.ExplorerManager.ContactGroupExplorer.Focused Then ABAdvancedSearchButtonItem.RaiseClick(eEventSource.Code)
+                        If Not My.MyApplication.ExplorerManager.ContactGroupExplorer Is Nothing AndAlso My.MyApplication.ExplorerManager.ContactGroupExplorer.Visible Then
+                            If My.MyApplication.ExplorerManager.ContactGroupExplorer.Focused Then ABAdvancedSearchButtonItem.RaiseClick(eEventSource.Code)
                         ElseIf StartUpPage Is Nothing OrElse Not StartUpPage.MostRecentlyUsedFile.IsActive Then
                             SearchInButtonItem_Click(Nothing, Nothing)
                         End If
@@ -233,7 +233,7 @@ Partial Public Class GartaNiaExplorer
                         If node Is Nothing OrElse (Not node Is Nothing AndAlso _
                                     (node.NodeType = NodeType.ContactGroup OrElse _
                                     node.NodeType = NodeType.MailFolders OrElse _
-                                    (node.NodeType = NodeType.FileFolder AndAlso CType(node, Nodes.FileFolder).FolderType = FileFolder.FolderTypes.ProjectBasket))) Then
+                                    (node.NodeType = NodeType.FileFolder AndAlso CType(node, Nodes.FileFolder).FolderType = Fundamentals.Model.FileFolder.FolderTypes.ProjectBasket))) Then
                             Exit Sub
                         End If
 
@@ -321,7 +321,7 @@ Partial Public Class GartaNiaExplorer
                     Case HotKey.HotKeyAction.OpenFavouriteSharedContent
                         ' Only the workspace root folder qualifies, but the exit below runs in
                         ' every case.
-                        If GartaNia.Client.Common.MyApplication.ExplorerManager.OUTree.SelectedNodeBase.NodeType = NodeType.WSFolder AndAlso GartaNia.Client.Common.MyApplication.ExplorerManager.OUTree.SelectedNodeBase.Id = CInt(ROOTWSFOLDER.Workspace) Then
+                        If My.MyApplication.ExplorerManager.OUTree.SelectedNodeBase.NodeType = NodeType.WSFolder AndAlso My.MyApplication.ExplorerManager.OUTree.SelectedNodeBase.Id = CInt(ROOTWSFOLDER.Workspace) Then
                             Dim action As New ActionModel.FavouriteContentAction
                             action.Explorer = OUTreeExplorer
                             action.Job = Job.ADD_FOLDER_FAVOURITE
@@ -483,7 +483,7 @@ Partial Public Class GartaNiaExplorer
 
             'allow this option only for a specific account
             If Not String.IsNullOrEmpty(strName) AndAlso strName.ToUpper() = "QATESTER" Then
-                Dim tarrPerfomanceTest As New PerfomanceTest.PerfomanceTestForm
+                Dim tarrPerfomanceTest As New PerfomanceTest.PerformanceEvaluation
                 tarrPerfomanceTest.ShowDialog()
             End If
         End If
@@ -538,7 +538,7 @@ Partial Public Class GartaNiaExplorer
                 ' The preview copy handler gets the first chance, then a focused preview keeps the
                 ' key for itself.
                 If HotKeyDown_DocumentPreview_CopyHandler(sender, e) Then Exit Sub
-                If GartaNia.Client.Common.MyApplication.ExplorerManager.CurrentExplorer IsNot Nothing AndAlso GartaNia.Client.Common.MyApplication.ExplorerManager.CurrentExplorer.FocusIsInDocumentPreview Then
+                If My.MyApplication.ExplorerManager.CurrentExplorer IsNot Nothing AndAlso My.MyApplication.ExplorerManager.CurrentExplorer.FocusIsInDocumentPreview Then
                     e.Handled = False
                     Exit Sub
                 ElseIf HotKeyDown_CanCutCopyOrPasteObject() Then

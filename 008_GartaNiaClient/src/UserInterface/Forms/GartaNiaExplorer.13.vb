@@ -159,7 +159,7 @@ Partial Public Class GartaNiaExplorer
     ''' </summary>
     Public Sub ShowParentFileControl(ByVal sender As Object, ByVal sourceOfCall As SourceOfCallTheMethod)
         If (Not CurrentExplorer Is Nothing) AndAlso (Not CurrentExplorer.IsOpenedFromFavouriteTab) Then
-            If Settings.GetInstance.ShowParentFileControlInExplorer Then
+            If GartaNia.Fundamentals.Model.Settings.GetInstance.ShowParentFileControlInExplorer Then
                 If (Not ParentFileControl Is Nothing) Then
                     If Me.OrganisationTab.Checked OrElse Me.MediaTabItem.Checked Then
                         ' The sender must be the organisation tab even when only the media tab is
@@ -259,7 +259,7 @@ Partial Public Class GartaNiaExplorer
     ''' <summary>
     ''' Passing Nothing clears the current file.
     ''' </summary>
-    Public Sub SetCurrentFile(ByVal newFile As File)
+    Public Sub SetCurrentFile(ByVal newFile As GartaNia.Fundamentals.Model.File)
         If Not newFile Is Nothing Then
             _CurrentFile = newFile
         Else

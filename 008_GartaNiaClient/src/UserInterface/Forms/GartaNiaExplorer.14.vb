@@ -252,7 +252,7 @@ Namespace UserInterface.Forms
                     If TypeOf (OUTree.SelectedNodeBase) Is Fundamentals.Model.Nodes.FileFolder Then
                         Dim lfilefolder As Fundamentals.Model.Nodes.FileFolder = OUTree.SelectedNodeBase
                         Dim fileFolderId As Integer = lfilefolder.Id
-                        Dim cnPerm As Boolean = Not lfilefolder.ParentFileIsLocked AndAlso CommonFunctions.FileFolderPermission(fileFolderId).HasPermission([Function].DocumentCreate) AndAlso lfilefolder.PACReferenceId = 0
+                        Dim cnPerm As Boolean = Not lfilefolder.ParentFileIsLocked AndAlso CommonFunctions.FileFolderPermission(fileFolderId).HasPermission([Function].Document_Create) AndAlso lfilefolder.PACReferenceId = 0
                         ' Admins never get True here, whatever their folder permission, because
                         ' the non-admin test is folded into the draft/publish flag.
                         Dim cnPermForDraftAndPublish As Boolean = Not MyApplication.Provider.IsAdmin And cnPerm

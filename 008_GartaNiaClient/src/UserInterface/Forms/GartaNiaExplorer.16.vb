@@ -95,7 +95,7 @@ Partial Public Class GartaNiaExplorer
         ' closed otherwise. Errors here are only logged.
         Try
             If SigningExplorerNew.EnvelopeSearchFilter1 IsNot Nothing AndAlso SigningExplorerNew.EnvelopeSearchFilter1.Visible AndAlso SigningExplorerNew.EnvelopeSearchFilter1.QuickSearchTextBoxX IsNot Nothing AndAlso SigningExplorerNew.EnvelopeSearchFilter1.QuickSearchTextBoxX.Visible Then
-                MyApplication.ShowFeatureAd(Feature.FeatureEnum.QUICK_SEARCH, SigningExplorerNew.EnvelopeSearchFilter1.QuickSearchTextBoxX, Me)
+                MyApplication.ShowFeatureAd(Fundamentals.Model.Feature.FeatureEnum.QUICK_SEARCH, SigningExplorerNew.EnvelopeSearchFilter1.QuickSearchTextBoxX, Me)
             Else
                 MyApplication.CloseFeatureAd()
             End If
@@ -385,9 +385,9 @@ Partial Public Class GartaNiaExplorer
             End If
 
             ' Try load 
-            Dim aFC As AutomaticFileCreation
+            Dim aFC As Fundamentals.Model.Integration.AutomaticFileCreation
             Try
-                aFC = AutomaticFileCreation.LoadByName(My.MyApplication.Provider, configName)
+                aFC = Fundamentals.Model.Integration.AutomaticFileCreation.LoadByName(My.MyApplication.Provider, configName)
             Catch ex As Exception
                 errorMsg = errorMsg & vbCrLf & ex.Message
                 Return False
@@ -410,11 +410,11 @@ Partial Public Class GartaNiaExplorer
             End If
 
             ' Find root folder
-            Dim exceptionType = AutomaticFileCreation.ExceptionType.Undefined
+            Dim exceptionType = Fundamentals.Model.Integration.AutomaticFileCreation.ExceptionType.Undefined
             Dim rootFolderNode As NodeBase = AutomaticFileCreation_GetRootFolderNode(errorMsg, aFC, exceptionType)
             If rootFolderNode Is Nothing Then
                 ' A generic message is added only when the lookup left exceptionType Undefined.
-                If exceptionType = AutomaticFileCreation.ExceptionType.Undefined Then
+                If exceptionType = Fundamentals.Model.Integration.AutomaticFileCreation.ExceptionType.Undefined Then
                     errorMsg = errorMsg & vbCrLf & GetLabel("@General_RootFolderNotFound", aFC.PathToRootFolder)
                 End If
 
@@ -423,25 +423,25 @@ Partial Public Class GartaNiaExplorer
                 queue.Push(rootFolderNode)
             End If
 
-            Dim archiveStructureStruct As AutomaticFileCreation.ArchiveStructureType = AutomaticFileCreation.ArchiveStructConvertToEnum(aFC.ArchiveStructure.Trim)
+            Dim archiveStructureStruct As Fundamentals.Model.Integration.AutomaticFileCreation.ArchiveStructureType = Fundamentals.Model.Integration.AutomaticFileCreation.ArchiveStructConvertToEnum(aFC.ArchiveStructure.Trim)
 
             ' Find archive structure node 
             Dim parentId As Integer = 0
-            Dim parentNodeType = NodeType.Undefined
+            Dim parentNodeType = Fundamentals.Enums.NodeType.Undefined
 
             ' Any archive structure other than these two leaves parentId at 0, which ends the run
             ' with False.
             Select Case archiveStructureStruct
-                Case AutomaticFileCreation.ArchiveStructureType.FullStructure
+                Case Fundamentals.Model.Integration.AutomaticFileCreation.ArchiveStructureType.FullStructure
 
                     ' With the full structure, the folder hierarchy is found or created and the
                     ' file goes into the resulting folder.
                     parentId = AutomaticFileCreation_FindOrCreateArchiveStructureHierarchy(errorMsg, aFC)
 
                     ' File will be created in folder
-                    parentNodeType = NodeType.OUFolder
+                    parentNodeType = Fundamentals.Enums.NodeType.OUFolder
 
-                Case AutomaticFileCreation.ArchiveStructureType.ArchiveCabinetOnly
+                Case Fundamentals.Model.Integration.AutomaticFileCreation.ArchiveStructureType.ArchiveCabinetOnly
 
                     ' With the cabinet-only structure, the file goes directly under the configured
                     ' node, using its own node type.
@@ -460,7 +460,7 @@ Partial Public Class GartaNiaExplorer
             ' Now we create file
             Dim lastOU_or_OUFolderNode As NodeBase = AutomaticFileCreation_GetOU_or_OUFolderNodeById(errorMsg, parentId, parentNodeType, exceptionType)
             If lastOU_or_OUFolderNode Is Nothing Then
-                If exceptionType = AutomaticFileCreation.ExceptionType.Undefined Then
+                If exceptionType = Fundamentals.Model.Integration.AutomaticFileCreation.ExceptionType.Undefined Then
                     errorMsg = errorMsg & vbCrLf & GetLabel("@General_ArchiveCabinetNotFound", parentId.ToString)
                 End If
 
@@ -469,7 +469,7 @@ Partial Public Class GartaNiaExplorer
 
             ' Check cases limit
             ' Check if create file in archive cabinet level
-            If archiveStructureStruct = AutomaticFileCreation.ArchiveStructureType.ArchiveCabinetOnly Then
+            If archiveStructureStruct = Fundamentals.Model.Integration.AutomaticFileCreation.ArchiveStructureType.ArchiveCabinetOnly Then
                 ' The case limit applies only when files are created directly at cabinet level.
                 Dim numCases As Integer = GetFileCountByParent(My.MyApplication.Provider, lastOU_or_OUFolderNode.Id, lastOU_or_OUFolderNode.NodeType)
 
@@ -487,7 +487,7 @@ Partial Public Class GartaNiaExplorer
                 ' The limit is inclusive. With a limit of 1000 and 1000 existing files, creation
                 ' is refused.
                 If numCases >= casesLimit Then
-                    If exceptionType = AutomaticFileCreation.ExceptionType.Undefined Then
+                    If exceptionType = Fundamentals.Model.Integration.AutomaticFileCreation.ExceptionType.Undefined Then
                         errorMsg = errorMsg & vbCrLf & GetLabel("@General_CasesEWxceededLimit", casesLimit.ToString)
                     End If
                     Return False
@@ -496,7 +496,7 @@ Partial Public Class GartaNiaExplorer
 
             queue.Push(lastOU_or_OUFolderNode)
 
-            Dim tree As OU = Nothing
+            Dim tree As GartaNia.Client.UI.GartaniaTreeView.OU = Nothing
             If My.Application.GartaNiaExplorer.OUTree IsNot Nothing Then
                 tree = My.Application.GartaNiaExplorer.OUTree
             End If
@@ -532,7 +532,7 @@ Partial Public Class GartaNiaExplorer
     ''' The arguments travel to the action as XML in UserDefinedTag and are parsed back after
     ''' Execute. newFileId is set only when that XML parses.
     ''' </summary>
-    Private Function AutomaticFileCreation_CreateFile(ByRef errorMsg As String, lastOU_or_OUFolderNode As NodeBase, tree As OU, ByRef createFileArguments As ClientObjects.AutomaticFileCreation.CreateFileArgs, ByRef newFileId As Integer) As DialogResult
+    Private Function AutomaticFileCreation_CreateFile(ByRef errorMsg As String, lastOU_or_OUFolderNode As NodeBase, tree As GartaNia.Client.UI.GartaniaTreeView.OU, ByRef createFileArguments As ClientObjects.AutomaticFileCreation.CreateFileArgs, ByRef newFileId As Integer) As DialogResult
 
         Dim newFileAction = New FileAction()
 

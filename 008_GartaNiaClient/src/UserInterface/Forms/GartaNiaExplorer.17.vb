@@ -454,7 +454,7 @@ Namespace UserInterface.Forms
                                                                             ExceptionType) As Fundamentals.Model. _
                                                                              Nodes.NodeBase
 
-            Dim lastOUFolder As OUFolder
+            Dim lastOUFolder As GartaNia.Fundamentals.Model.OUFolder
             Dim parentOU As OrganizationalUnit
 
             Dim oUId As Integer = 0
@@ -474,7 +474,7 @@ Namespace UserInterface.Forms
                         End If
 
                     Case NodeType.OUFolder
-                        lastOUFolder = OUFolder.LoadById(My.MyApplication.Provider, lastOUID_or_OUFolderId, False)
+                        lastOUFolder = GartaNia.Fundamentals.Model.OUFolder.LoadById(My.MyApplication.Provider, lastOUID_or_OUFolderId, False)
 
                         If (lastOUFolder IsNot Nothing) Then
                             oUId = lastOUFolder.OUId
@@ -806,7 +806,7 @@ Namespace UserInterface.Forms
         Private Function AutomaticFileCreation_LocateOUFolder(ByRef errorMsg As String, ByVal OUFolderId As Integer) _
                                                                                                           As Boolean
 
-            Dim foundOUFolder As OUFolder = OUFolder.LoadById(My.MyApplication.Provider, OUFolderId, False)
+            Dim foundOUFolder As GartaNia.Fundamentals.Model.OUFolder = GartaNia.Fundamentals.Model.OUFolder.LoadById(My.MyApplication.Provider, OUFolderId, False)
 
             If (foundOUFolder Is Nothing) Then
                 errorMsg += vbNewLine + GetLabel("@General_ArchiveCabinetNotFound", OUFolderId.ToString)

@@ -249,7 +249,7 @@ Partial Public Class GartaNiaExplorer
                     shortcutTargetDocument = My.MyApplication.DocumentByDNO_GetByDNOShortcut(dnoPath)
                 End If
                 If shortcutTargetDocument IsNot Nothing Then
-                    isTemplate = shortcutTargetDocument.Type = DocumentType.Template
+                    isTemplate = shortcutTargetDocument.Type = Fundamentals.Enums.DocumentType.Template
                 End If
 
             End If
@@ -423,7 +423,7 @@ Partial Public Class GartaNiaExplorer
             Return
         End If
         Dim noPermissions As Boolean
-        Dim folderWithId = FileFolder.LoadById(Common.MyApplication.Provider, CInt(folderId), False)
+        Dim folderWithId = Fundamentals.Model.FileFolder.LoadById(Common.MyApplication.Provider, CInt(folderId), False)
         If folderWithId IsNot Nothing Then
             Common.MyApplication.ExplorerManager.LocateItem(NodeType.FileFolder, folderWithId.Id, True, -1, False)
             Return

@@ -440,7 +440,7 @@ Namespace UserInterface.Forms
 
             ' Templates skip the permission check and the after-locate actions, and always count
             ' as success.
-            If doc.Type = DocumentType.Template Then
+            If doc.Type = Fundamentals.Enums.DocumentType.Template Then
                 LocateTemplate(doc, Nothing, False, Nothing)
                 success = True
                 GoTo exitSub
@@ -463,10 +463,10 @@ Namespace UserInterface.Forms
                     ' The email group state is reset for this document before locating it, when
                     ' its parent folder is an EmailGroup folder.
                     If doc.ParentType = NodeType.FileFolder Then
-                        Dim fldr As FileFolder = FileFolder.LoadById(GartaNia.Client.Common.MyApplication.Provider, doc.ParentId, False)
-                        If Not fldr Is Nothing AndAlso fldr.FolderType = FileFolder.FolderTypes.EmailGroup Then
+                        Dim fldr As GartaNia.Fundamentals.Model.FileFolder = Fundamentals.Model.FileFolder.LoadById(GartaNia.Client.Common.MyApplication.Provider, doc.ParentId, False)
+                        If Not fldr Is Nothing AndAlso fldr.FolderType = Fundamentals.Model.FileFolder.FolderTypes.EmailGroup Then
                             ' Reset Email Group if it is open for this document
-                            FileFolder.SaveEmailGroupStateByParentAndDocumentId(GartaNia.Client.Common.MyApplication.Provider, fldr.Id, doc.Id.ToString, GartaNia.Client.Common.MyApplication.ApplicationUserPreferences.EmailGroup, True)
+                            Fundamentals.Model.FileFolder.SaveEmailGroupStateByParentAndDocumentId(GartaNia.Client.Common.MyApplication.Provider, fldr.Id, doc.Id.ToString, GartaNia.Client.Common.MyApplication.ApplicationUserPreferences.EmailGroup, True)
                         End If
                     End If
 
@@ -525,13 +525,13 @@ exitSub:
         End Function
 
         Public Function GetBehaviorFromSettings() As SettingDropDownItemNew
-            Dim dropDownValue As DropDownValueNew = CType(Settings.AllSettings(SettingEnum.ShortcutsAndEmailBehavior).Value, DropDownValueNew)
+            Dim dropDownValue As DropDownValueNew = CType(GartaNia.Fundamentals.Model.Settings.AllSettings(SettingEnum.ShortcutsAndEmailBehavior).Value, DropDownValueNew)
 
             Return dropDownValue.Value(TypeSetting.DefaultValue)
         End Function
 
         Public Function GetImplicitDocShortcutPermissionFromSettings() As SettingDropDownItemNew
-            Dim dropDownValue As DropDownValueNew = CType(Settings.AllSettings(SettingEnum.ImplicitDocumentShortcutPermission).Value, DropDownValueNew)
+            Dim dropDownValue As DropDownValueNew = CType(GartaNia.Fundamentals.Model.Settings.AllSettings(SettingEnum.ImplicitDocumentShortcutPermission).Value, DropDownValueNew)
             Return dropDownValue.Value(TypeSetting.DefaultValue)
         End Function
 
@@ -655,10 +655,10 @@ exitSub:
                 ' Documents in MediaItem folders are located through LocateMediaItem, not through
                 ' the grid.
                 If document.ParentType = NodeType.FileFolder Then
-                    Dim parentFlr As FileFolder = FileFolder.LoadById(My.MyApplication.Provider, document.ParentId, False)
+                    Dim parentFlr As GartaNia.Fundamentals.Model.FileFolder = Fundamentals.Model.FileFolder.LoadById(My.MyApplication.Provider, document.ParentId, False)
 
                     If parentFlr IsNot Nothing Then
-                        isMediaItem = parentFlr.FolderType = FileFolder.FolderTypes.MediaItem
+                        isMediaItem = parentFlr.FolderType = Fundamentals.Model.FileFolder.FolderTypes.MediaItem
                     End If
                 End If
 

@@ -80,7 +80,7 @@ Partial Public Class GartaNiaExplorer
     End Function
 
 
-    Private Function LocateShortcut(ByVal shortcutId As Integer, ByVal document As Document, ByVal shortcutFileName As String) As Boolean
+    Private Function LocateShortcut(ByVal shortcutId As Integer, ByVal document As GartaNia.Fundamentals.Model.Document, ByVal shortcutFileName As String) As Boolean
         ' Unlike the folder and department loaders, this checks for the tree first. Without a
         ' tree, no message is shown.
         If Me.OUTree Is Nothing Then
@@ -162,7 +162,7 @@ Partial Public Class GartaNiaExplorer
     End Function
 
 
-    Private Function LoadFromDbAndCheckDocumentShortcut(ByVal shortcutId As Integer, ByVal document As Document, ByVal shortcutFileName As String) As GartaNia.Fundamentals.Model.Shortcut.Shortcut
+    Private Function LoadFromDbAndCheckDocumentShortcut(ByVal shortcutId As Integer, ByVal document As GartaNia.Fundamentals.Model.Document, ByVal shortcutFileName As String) As GartaNia.Fundamentals.Model.Shortcut.Shortcut
         Dim shortcut As GartaNia.Fundamentals.Model.Shortcut.Shortcut = GartaNia.Fundamentals.Model.Shortcut.Shortcut.LoadById(My.MyApplication.Provider, shortcutId)
         If shortcut Is Nothing Then
             Dim Msg As String = Client.Label.GetLabel("@General_ShrtcutNotFound", New String() {shortcutFileName})
@@ -279,11 +279,11 @@ Partial Public Class GartaNiaExplorer
             End If
             'get create permission
             Dim newDocumentPermission As Boolean = False
-            Dim template As Document = Nothing
+            Dim template As Fundamentals.Model.Document = Nothing
             ' Only file folders and files can receive a new document. For other node types the
             ' method returns True and does nothing.
-            If TypeOf selectedNode Is FileFolder Then
-                Dim selectedFileFolder As FileFolder = DirectCast(selectedNode, FileFolder)
+            If TypeOf selectedNode Is GartaNia.Fundamentals.Model.Nodes.FileFolder Then
+                Dim selectedFileFolder As GartaNia.Fundamentals.Model.Nodes.FileFolder = DirectCast(selectedNode, GartaNia.Fundamentals.Model.Nodes.FileFolder)
                 ' Creating a document needs three things: the node and its parent file must be
                 ' unlocked, publish-or-draft permission, and CreateDocument permission.
                 newDocumentPermission = (Not selectedNode.LockedOrParentFileLocked() AndAlso ActionModel.DocumentAction.HasNewDocumentPermissionForPublishOrDraft(Client.CommonFunctions.FileFolderPermission(selectedFileFolder.Id)) AndAlso Client.CommonFunctions.FileFolderPermission(selectedFileFolder.Id).HasPermission([Function].CreateDocument))
@@ -304,7 +304,7 @@ Partial Public Class GartaNiaExplorer
 
             ' The template is loaded only after the create permission passed, so a denied user
             ' causes no load.
-            template = Document.LoadById(Common.MyApplication.Provider, templateId, False, False, False, False, False, False, False)
+            template = Fundamentals.Model.Document.LoadById(Common.MyApplication.Provider, templateId, False, False, False, False, False, False, False)
             If Not CanViewTemplate(template) Then
                 'we dont have permission to view template.
                 MyBase.MsgBox(Client.Label.GetLabel("@General_NoPermissionsToCreateDocFromTemplate"), MsgBoxStyle.Exclamation, "GartaNia", Nothing)
@@ -329,7 +329,7 @@ Partial Public Class GartaNiaExplorer
     End Function
 
 
-    Public Sub LocateTemplate(ByVal document As Document, ByVal progress As GartaNia.Client.App.RunningProcess, ByVal showEmptyFolderIfNotPermissionsToViewTemplates As Boolean, ByVal parentForm As Form)
+    Public Sub LocateTemplate(ByVal document As GartaNia.Fundamentals.Model.Document, ByVal progress As GartaNia.Client.App.RunningProcess, ByVal showEmptyFolderIfNotPermissionsToViewTemplates As Boolean, ByVal parentForm As Form)
         ' Without the general ViewTemplate permission, access is always denied. The check on this
         ' single template is skipped when an empty folder may be shown instead.
         If Not Client.CommonFunctions.GeneralPermission.HasPermission([Function].ViewTemplate) OrElse (Not showEmptyFolderIfNotPermissionsToViewTemplates AndAlso Not CanViewTemplate(document)) Then
@@ -419,7 +419,7 @@ Partial Public Class GartaNiaExplorer
         My.Application.ActivateTemplateExplorer = True
     End Sub
 
-    Public Sub LocateTemplate(ByVal document As Document, ByVal calledFromLoggingForm As Boolean, ByVal doNotCreateNewTemplateExploreForm As Boolean, ByVal progress As GartaNia.Client.App.RunningProcess, ByVal showEmptyFolderIfNotPermissionsToViewTemplates As Boolean, ByVal parentForm As Form)
+    Public Sub LocateTemplate(ByVal document As GartaNia.Fundamentals.Model.Document, ByVal calledFromLoggingForm As Boolean, ByVal doNotCreateNewTemplateExploreForm As Boolean, ByVal progress As GartaNia.Client.App.RunningProcess, ByVal showEmptyFolderIfNotPermissionsToViewTemplates As Boolean, ByVal parentForm As Form)
         ' This overload always sets DoNotActivateExplorer. It stores the flags that the other
         ' overload reads, and only then delegates to it.
         Me.DoNotActivateExplorer = True

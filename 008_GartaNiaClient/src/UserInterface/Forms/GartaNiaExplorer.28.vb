@@ -30,7 +30,7 @@ Partial Public Class GartaNiaExplorer
     ''' explorer in the document area. An empty needSetCurrentChar becomes
     ''' "Show&amp;First&amp;Letter", the same token that search nodes always pass to RefreshGrid.
     ''' </summary>
-    Public Sub RefreshContactExplorer(ByVal oNode As Node, ByVal needReloadLetters As Boolean, ByVal needSetCurrentChar As String, ByVal reloadData As Boolean) Implements IHotKeysDefinable.RefreshContactExplorer
+    Public Sub RefreshContactExplorer(ByVal oNode As Node, ByVal needReloadLetters As Boolean, ByVal needSetCurrentChar As String, ByVal reloadData As Boolean)
         ' Set default logic on select currentChar
         If String.IsNullOrEmpty(needSetCurrentChar) Then
             needSetCurrentChar = "Show&First&Letter"
@@ -376,7 +376,7 @@ Partial Public Class GartaNiaExplorer
     ''' Reloads the children of one address-book branch root. It returns without action for an empty
     ''' tree, for EmailAccount (whose root is Nothing) and for types not listed below.
     ''' </summary>
-    Public Sub RefreshABTree(ByVal currentTypeNode As ContactTypeTreeView.CurrentTypeNode, Optional ByVal respondToSelect As Boolean = True) Implements IHotKeysDefinable.RefreshABTree
+    Public Sub RefreshABTree(ByVal currentTypeNode As ContactTypeTreeView.CurrentTypeNode, Optional ByVal respondToSelect As Boolean = True)
         If Me.ContactTree Is Nothing OrElse Me.ContactTree.Nodes.Count = 0 Then
             Return
         End If
@@ -480,7 +480,7 @@ Partial Public Class GartaNiaExplorer
     ''' the load returns.
     ''' </summary>
     Public Sub AB_LocateUser(ByVal userId As Integer)
-        Dim loadedUser As User = User.LoadById(My.MyApplication.Provider, userId, False, False)
+        Dim loadedUser As GartaNia.Fundamentals.Model.Users.User = User.LoadById(My.MyApplication.Provider, userId, False, False)
         AB_LocateUser(loadedUser)
     End Sub
 

@@ -91,7 +91,7 @@ Namespace UserInterface.Forms
         ''' Switches to the Address Book tab, moves to the all-users node and reloads the grid. It
         ''' then selects the user and warns if the user is not found.
         ''' </summary>
-        Public Sub AB_LocateUser(user As User)
+        Public Sub AB_LocateUser(user As GartaNia.Fundamentals.Model.Users.User)
             If DnoExists Then
                 DNOProcessed = True
             End If
@@ -423,7 +423,7 @@ Namespace UserInterface.Forms
                 ABPermissionsRibbonBar.Location = New Point(1200, 0)
                 ' The address book permissions button needs both the permission and the Advanced
                 ' security setting for the current user.
-                Dim isAdvancedPermissions As Boolean = (CType(Settings.AllSettings(SettingEnum.SecuritySecurityPermissions).Value, DropDownValueNew).Value(TypeSetting.CurrentUser) = SettingDropDownItemNew.SecurityPermission.Advanced)
+                Dim isAdvancedPermissions As Boolean = (CType(GartaNia.Fundamentals.Model.Settings.AllSettings(SettingEnum.SecuritySecurityPermissions).Value, DropDownValueNew).Value(TypeSetting.CurrentUser) = SettingDropDownItemNew.SecurityPermission.Advanced)
 
                 ABModulePermissionsButtonItem.Visible = GeneralPermission.HasPermission(5003)
                 ABAddressBookPermissionsButtonItem.Visible = GeneralPermission.HasPermission(8008) AndAlso isAdvancedPermissions

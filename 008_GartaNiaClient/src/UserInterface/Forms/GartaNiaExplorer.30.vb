@@ -359,7 +359,7 @@ Partial Public Class GartaNiaExplorer
     ''' </summary>
     ''' <param name="group"></param>
     ''' <remarks></remarks>
-    Public Sub UserGroup_ShowProperties(ByVal group As Group)
+    Public Sub UserGroup_ShowProperties(ByVal group As GartaNia.Fundamentals.Model.Users.Group)
 
         ' A group id of 0 is treated like no group, and no info is shown.
         If group IsNot Nothing AndAlso group.GroupId <> 0 Then

@@ -56,7 +56,7 @@ Partial Public Class GartaNiaExplorer
         lastSearch.SearchCompanies = True
         lastSearch.SearchPersons = True
 
-        Dim actNode As Node = ContactTree.SelectedTypeNode
+        Dim actNode As Node = ContactTree.SelectedNode
         Dim actNodeTypeId As Integer
         Dim actNodeText As String = String.Empty
 
@@ -122,7 +122,7 @@ Partial Public Class GartaNiaExplorer
         ' lowercased "all lists" label.
         Dim searchOnAllLists As Boolean = (lastSearch.ContactListId < 0)
 
-        Dim actNode As Node = ContactTree.SelectedTypeNode
+        Dim actNode As Node = ContactTree.SelectedNode
         Dim actNodeTypeId As Integer
         Dim actNodeText As String = String.Empty
 

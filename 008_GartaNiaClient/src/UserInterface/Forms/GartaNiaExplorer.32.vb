@@ -433,7 +433,7 @@ Partial Public Class GartaNiaExplorer
             ' Everything else, such as Windows files or Outlook items, needs CanMove plus both the
             ' file and the document management rights on the target.
             If ItemMoveHelper.CanMove(targetNode, False, Nothing, reason) Then
-                If FileStatus.Object_CanManageFile(Common.MyApplication.Provider, DirectCast(targetNode.Tag, NodeBase).NodeType, DirectCast(targetNode.Tag, NodeBase).Id, True, Nothing) AndAlso FileStatus.Object_CanManageDocument(Common.MyApplication.Provider, DirectCast(targetNode.Tag, NodeBase).NodeType, DirectCast(targetNode.Tag, NodeBase).Id, targetNode.Tag, True) Then
+                If Fundamentals.Model.FileStatus.Object_CanManageFile(Common.MyApplication.Provider, DirectCast(targetNode.Tag, NodeBase).NodeType, DirectCast(targetNode.Tag, NodeBase).Id, True, Nothing) AndAlso Fundamentals.Model.FileStatus.Object_CanManageDocument(Common.MyApplication.Provider, DirectCast(targetNode.Tag, NodeBase).NodeType, DirectCast(targetNode.Tag, NodeBase).Id, targetNode.Tag, True) Then
                     e.Effect = DragDropEffects.Copy
                 Else
                     e.Effect = DragDropEffects.Scroll

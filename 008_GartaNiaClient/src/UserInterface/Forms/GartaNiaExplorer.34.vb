@@ -181,7 +181,7 @@ Namespace UserInterface.Forms
                             ' MyApplication.Provider, is what gets disposed right after.
                             Dim provider1 As Provider = Client.Common.MyApplication.Provider.Clone
                             AddDnDTempoLog("OUTree.DragDrop - 9")
-                            FeatureTrack.FeatureTrack.Track(provider1, Feature.FeatureEnum.SendToOutlook)
+                            FeatureTrack.FeatureTrack.Track(provider1, Fundamentals.Model.Feature.FeatureEnum.SendToOutlook)
                             provider1?.Dispose()
                             provider1 = Nothing
                         End If

@@ -218,7 +218,7 @@ Partial Public Class GartaNiaExplorer
 
                     ' One document without copy permission cancels the whole batch, and no copy
                     ' has been made at that point. Non-document nodes are not checked.
-                    If Not permission.HasPermission([Function].DocumentCopyAndPaste) Then
+                    If Not permission.HasPermission(Fundamentals.Enums.Function.DocumentCopyAndPaste) Then
                         MsgBox(Label.GetLabel("@General_NoPermissionsToCopyDocuments"), MsgBoxStyle.Exclamation, Label.GetLabel("@general_gartania"), Nothing)
                         Return False
                     End If
@@ -534,7 +534,7 @@ Partial Public Class GartaNiaExplorer
         AddDnDTempoLog("ImportFileFromPathDnDStyle - Enter (APT=" & Thread.CurrentThread.GetApartmentState().ToString() & ")")
 
         Try
-            If String.IsNullOrWhiteSpace(fileFullPath) OrElse Not File.Exists(fileFullPath) Then
+            If String.IsNullOrWhiteSpace(fileFullPath) OrElse Not Fundamentals.Model.File.Exists(fileFullPath) Then
                 AddDnDTempoLog("ImportFileFromPathDnDStyle - Invalid path")
                 Return False
             End If
@@ -631,7 +631,7 @@ Partial Public Class GartaNiaExplorer
         ' Without the MailList licence module, the permission is treated as denied and is not
         ' queried.
         If hasLicense Then
-            hasPermission = CommonFunctions.GeneralPermission.HasPermission([Function].MailList)
+            hasPermission = CommonFunctions.GeneralPermission.HasPermission(Fundamentals.Enums.Function.MailList)
         Else
             hasPermission = False
         End If

@@ -165,7 +165,7 @@ Partial Public Class GartaNiaExplorer
             ' and cached, unless it resolves to the zero member, in which case it is read again on
             ' every access.
             If _SettingSearchResultMaximumNumber = Nothing Then
-                Dim settingNew As Setting.SettingDropDownItemNew = CType(Settings.AllSettings(Setting.SettingEnum.Setting_MaximalNumberOfSearchResults).Value, Setting.DropDownValueNew).Value(Setting.TypeSetting.System)
+                Dim settingNew As Setting.SettingDropDownItemNew = CType(GartaNia.Fundamentals.Model.Settings.AllSettings(Setting.SettingEnum.Setting_MaximalNumberOfSearchResults).Value, Setting.DropDownValueNew).Value(Setting.TypeSetting.System)
                 _SettingSearchResultMaximumNumber = settingNew
             End If
             Return _SettingSearchResultMaximumNumber
@@ -192,7 +192,7 @@ Partial Public Class GartaNiaExplorer
         Return SearchResultNumberInteger
     End Function
 
-    Private Sub SearchFilter_KeyDown(sender As Object, e As KeyEventArgs) Handles SearchFilterFlowControl.KeyDown
+    Private Sub SearchFilter_KeyDown(sender As Object, e As KeyEventArgs) Handles _SearchFilterFlowControl.KeyDown
         ' Enter runs the search and is marked handled.
         If e.KeyData = Keys.Enter Then
             RunSearch(False, True, "", True)

@@ -493,7 +493,7 @@ Partial Public Class GartaNiaExplorer
                 Try
                     Dim clonedProvider As Fundamentals.Model.Providers.WebService.Provider = MyApplication.Provider.Clone()
                     clonedProvider.WebServerOfflineEventAllowed = False
-                    Log.LogException.LogFromClient(clonedProvider, ex.ToString, True)
+                    Fundamentals.Model.Log.LogException.LogFromClient(clonedProvider, ex.ToString, True)
                     If clonedProvider IsNot Nothing Then clonedProvider.Dispose()
                     clonedProvider = Nothing
                 Catch
@@ -523,7 +523,7 @@ Partial Public Class GartaNiaExplorer
             End If
         Catch ex As Exception
             Try
-                Log.LogException.LogFromClient(MyApplication.Provider, ex.ToString, True)
+                Fundamentals.Model.Log.LogException.LogFromClient(MyApplication.Provider, ex.ToString, True)
             Catch
             End Try
         End Try

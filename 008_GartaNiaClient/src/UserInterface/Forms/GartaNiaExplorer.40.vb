@@ -9,7 +9,7 @@ Imports GartaNia.Fundamentals.Model.Nodes
 Imports GartaNia.Fundamentals.Model
 Imports GartaNia.Fundamentals.Extensions
 Imports GartaNia.Client.UI.GartaniaTreeView
-Imports GartaNia.Client.ClientInterfaces.IExplorerManager
+Imports GartaNia.Client.ClientInterfaces
 Imports DevComponents.Editors
 
 Namespace UserInterface.Forms

@@ -193,13 +193,13 @@ Namespace UserInterface.Forms
                     Next
 
                 End If
-                Dim documentTypeList As New GartaNiaObjectList(Of DocumentType)()
+                Dim documentTypeList As New GartaNiaObjectList(Of Fundamentals.Model.DocumentType)()
 
                 ' Ids that load no document type are skipped. If none load, an existing
                 ' document-type filter stays cleared and no new one is added.
                 If docTypeIds IsNot Nothing Then
                     For Each dtId As Integer In docTypeIds
-                        Dim dt As DocumentType = DocumentType.LoadById(My.MyApplication.Provider, dtId)
+                        Dim dt As Fundamentals.Model.DocumentType = Fundamentals.Model.DocumentType.LoadById(My.MyApplication.Provider, dtId)
                         If dt IsNot Nothing Then
                             documentTypeList.Add(dt)
                         End If
@@ -237,7 +237,7 @@ Namespace UserInterface.Forms
 
                     ' Every field matching fieldName gets the same fieldValue in the single
                     ' metaform filter.
-                    Dim fieldToAdd As GartaNiaObjectList(Of Field) = Field.LoadByNameList(My.MyApplication.Provider, fieldName, Nothing)
+                    Dim fieldToAdd As GartaNiaObjectList(Of Fundamentals.Model.MetaForms.Field) = Fundamentals.Model.MetaForms.Field.LoadByNameList(My.MyApplication.Provider, fieldName, Nothing)
 
                     If fieldToAdd IsNot Nothing AndAlso fieldToAdd.Count > 0 Then
 
@@ -246,11 +246,11 @@ Namespace UserInterface.Forms
                             sfMetaForms.FieldDictionary = New Fundamentals.Model.GartaNiaDictionary(Of Fundamentals.Model.MetaForms.Field, Object)()
                         End If
 
-                        For Each f As Field In fieldToAdd
+                        For Each f As Fundamentals.Model.MetaForms.Field In fieldToAdd
                             Dim dicContainsField As Boolean = False
                             ' Fields are matched by FieldId because the loaded Field objects are
                             ' separate instances from the stored keys.
-                            For Each fie As Field In sfMetaForms.FieldDictionary.Keys
+                            For Each fie As Fundamentals.Model.MetaForms.Field In sfMetaForms.FieldDictionary.Keys
                                 If fie.FieldId = f.FieldId Then
                                     dicContainsField = True
                                     sfMetaForms.FieldDictionary(fie) = fieldValue

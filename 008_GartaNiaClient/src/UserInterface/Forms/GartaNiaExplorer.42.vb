@@ -380,9 +380,9 @@ Namespace UserInterface.Forms
                                         End If
                                         OUTreeExplorer.HideAgendaColumns()
                                         FavouriteTabsHolder.Visible = False
-                                        OUTreeExplorer.ParentNodeType = NodeType.OU
-                                        If OUTree IsNot Nothing AndAlso OUTree.Nodes IsNot Nothing AndAlso OUTree.Nodes.Count > 0 AndAlso OUTree.Nodes(0) IsNot Nothing AndAlso OUTree.Nodes(0).Tag IsNot Nothing AndAlso TypeOf OUTree.Nodes(0).Tag Is NodeBase Then
-                                            OUTreeExplorer.Node = CType(OUTree.Nodes(0).Tag, NodeBase)
+                                        OUTreeExplorer.ParentNodeType = Fundamentals.Enums.NodeType.OU
+                                        If OUTree IsNot Nothing AndAlso OUTree.Nodes IsNot Nothing AndAlso OUTree.Nodes.Count > 0 AndAlso OUTree.Nodes(0) IsNot Nothing AndAlso OUTree.Nodes(0).Tag IsNot Nothing AndAlso TypeOf OUTree.Nodes(0).Tag Is Fundamentals.Model.Nodes.NodeBase Then
+                                            OUTreeExplorer.Node = CType(OUTree.Nodes(0).Tag, Fundamentals.Model.Nodes.NodeBase)
                                         End If
                                         OUTreeExplorer.Visible = True
                                         ' Events are held off while the selection is cleared, so
@@ -451,7 +451,7 @@ Namespace UserInterface.Forms
                     If FoundFile IsNot Nothing Then
                         ' Permission is read before the discarded check, but a discarded file is
                         ' reported as deleted whether or not the user may view it.
-                        Dim HasPermission As Boolean = FilePermission(FoundFile.Id).HasPermission([Function].ViewFile)
+                        Dim HasPermission As Boolean = FilePermission(FoundFile.Id).HasPermission(Fundamentals.Enums.Function.ViewFile)
                         If FoundFile.Discarded Then
                             BringToFrontRespectingState()
                             QuickSearchShowMsgFileDeleted(FoundFile, process)

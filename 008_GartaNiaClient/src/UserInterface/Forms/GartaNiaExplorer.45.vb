@@ -12,8 +12,8 @@ Namespace UserInterface.Forms
     Partial Public Class GartaNiaExplorer
         Inherits BaseClasses.FormBase
         Implements IMessageFilter
-        Implements Definitions.IHiddableForm
-        Implements Definitions.IHotKeysDefinable
+        Implements IHiddableForm
+        Implements IHotKeysDefinable
 
 #Region "Events Task GartaNia"
 

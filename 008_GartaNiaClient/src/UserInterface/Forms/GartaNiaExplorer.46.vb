@@ -222,7 +222,7 @@ Partial Public Class GartaNiaExplorer
                     Call New Menu.ContextMenu.Runtime(Job.LocateDocument, Notification.NotificationId, NodeType.Document,
                                                       TreeType.None, Notification.ReferenceId, Nothing, , Notification.Subject).Execute()
                 ElseIf sender Is TaskShowRelatedDocumentPropertiesButtonItem Then
-                    Dim relatedDocument As Document = Document.LoadById(My.MyApplication.Provider, Notification.ReferenceId,
+                    Dim relatedDocument As Fundamentals.Model.Document = Fundamentals.Model.Document.LoadById(My.MyApplication.Provider, Notification.ReferenceId,
                                                                         False, False, False, False, False, False, False)
                     ' The document must load to supply its title. A failed load shows a message
                     ' and stops before any action runs.
@@ -241,7 +241,7 @@ Partial Public Class GartaNiaExplorer
                         If Not My.Application.IsDirectoryValidated Then
                             If Not My.Application.ValidateDocumentStore() Then Exit Sub
                         End If
-                        Dim relatedDocument As Document = Document.LoadById(My.MyApplication.Provider, Notification.ReferenceId,
+                        Dim relatedDocument As Fundamentals.Model.Document = Fundamentals.Model.Document.LoadById(My.MyApplication.Provider, Notification.ReferenceId,
                                                                             False, False, False, False, False, False, False)
                         If relatedDocument Is Nothing Then
                             MsgBox(Label.GetLabel("@General_DocumentCannotBeRetrieved"), MsgBoxStyle.Exclamation,
@@ -287,7 +287,7 @@ Partial Public Class GartaNiaExplorer
                     Call New Menu.ContextMenu.Runtime(Job.LocateFile, Notification.NotificationId, NodeType.File,
                                                       TreeType.None, Notification.ReferenceId, , , Notification.Subject).Execute()
                 ElseIf sender Is TaskShowRelatedFilePropertiesButtonItem Then
-                    Dim relatedFile As File = File.LoadById(My.MyApplication.Provider, Notification.ReferenceId,
+                    Dim relatedFile As Fundamentals.Model.File = Fundamentals.Model.File.LoadById(My.MyApplication.Provider, Notification.ReferenceId,
                                                             False, False, True, True, False, False)
                     ' The file must load to supply its title. If it cannot be retrieved, the user
                     ' is told and no action runs.

@@ -280,7 +280,7 @@ Friend Sub CheckRibbonButtons(sender As Object, OUitem As OUItem, node As Node, 
                                 ((OUitem.Type <> NodeType.Document AndAlso
                                     OUitem.Type <> NodeType.MyInboxDocument) OrElse
                                 (OUitem.MajorVersion < 1 OrElse OUitem.IsLinkedDocument)) OrElse
-                                (OUitem.IsLetterMergeSource AndAlso OUitem.DocumentType = DocumentType.TextMergeTemplate) Then
+                                (OUitem.IsLetterMergeSource AndAlso OUitem.DocumentType = Fundamentals.Enums.DocumentType.TextMergeTemplate) Then
 
                             ExternalPublishButtonItem.Enabled = False
                         End If
@@ -290,7 +290,7 @@ Friend Sub CheckRibbonButtons(sender As Object, OUitem As OUItem, node As Node, 
                         ' also not be on an agenda, checked out, locked, PAC-referenced, daily
                         ' mail or already in signing.
                         Dim sendok As Boolean = True
-                        sendok = sendok AndAlso Document.IsSigningSupportedDocumentExtension(OUitem.Extension)
+                        sendok = sendok AndAlso Fundamentals.Model.Document.IsSigningSupportedDocumentExtension(OUitem.Extension)
                         sendok = sendok AndAlso OUitem.MajorVersion > 0 AndAlso OUitem.MinorVersion = 0
                         sendok = sendok AndAlso Not OUitem.AgendaItemId > 0
                         sendok = sendok AndAlso OUitem.CheckedOutToId = 0 AndAlso Not OUitem.LockedOrParentFileLocked AndAlso OUitem.PACReferenceId = 0 AndAlso Not OUitem.IsDailyMail AndAlso Not OUitem.IsInProcessSigning
@@ -508,7 +508,7 @@ multipleSelectionProcessDone:
                     Case NodeType.OrganizationalUnitFolder
                         CheckOUFolderNode(node, tagNodeBase)
                     Case NodeType.FileFolder
-                        Dim fileFolderFolderType As FileFolder.FolderTypes
+                        Dim fileFolderFolderType As GartaNia.Fundamentals.Model.FileFolder.FolderTypes
 
                         CheckFileFolderNode(node, tagNodeBase, fileFolderFolderType)
 
@@ -550,7 +550,7 @@ multipleSelectionProcessDone:
             CheckCreateRibbon()
 
             If OUitem IsNot Nothing Then
-                Document.IsSigningSupportedDocumentExtension(OUitem.Extension)
+                Fundamentals.Model.Document.IsSigningSupportedDocumentExtension(OUitem.Extension)
             End If
 
             'Determine permission

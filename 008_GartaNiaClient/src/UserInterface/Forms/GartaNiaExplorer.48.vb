@@ -36,7 +36,7 @@ Namespace UserInterface.Forms
         Public Shared Function AddWebLocatorWithClientShortcutInEmail() As Boolean
             ' The setting must hold a DropDownValueNew, or the cast throws. The result is True
             ' only for that one drop-down value.
-            Return CType(Settings.AllSettings(Setting.SettingEnum.ADD_WEB_LOCATOR_WITH_CLIENT_SHORTCUT_IN_EMAIL).Value, Setting.DropDownValueNew).Value = 10017
+            Return CType(GartaNia.Fundamentals.Model.Settings.AllSettings(Setting.SettingEnum.ADD_WEB_LOCATOR_WITH_CLIENT_SHORTCUT_IN_EMAIL).Value, Setting.DropDownValueNew).Value = 10017
         End Function
 
 #Region "Permissions"
@@ -306,7 +306,7 @@ Namespace UserInterface.Forms
             End If
 
             ' Recycle bin folders cannot be shared.
-            If ouItem.FolderType = FileFolder.FolderTypes.RecycleBin OrElse ouItem.InDiscardingRecycleBin Then
+            If ouItem.FolderType = Fundamentals.Model.FileFolder.FolderTypes.RecycleBin OrElse ouItem.InDiscardingRecycleBin Then
                 SetEnabledControlsWithChildren(ShareButtonItem, False, False, False, True)
             Else
                 SetEnabledControlsWithChildren(ShareButtonItem, True, False, False, True)
@@ -326,12 +326,12 @@ Namespace UserInterface.Forms
             NewAgendaFolderButtonItem.Enabled = False
 
             ' enable or disable button [Folder/File]  according to permission
-            If Not ouItem.FolderType = FileFolder.FolderTypes.Normal Then
+            If Not ouItem.FolderType = Fundamentals.Model.FileFolder.FolderTypes.Normal Then
                 FolderFileButtonItem.Enabled = False
             End If
 
             ' New email folders are allowed only in Normal and MailArchive folders.
-            If Not ouItem.FolderType = FileFolder.FolderTypes.Normal AndAlso Not ouItem.FolderType = FileFolder.FolderTypes.MailArchive Then
+            If Not ouItem.FolderType = Fundamentals.Model.FileFolder.FolderTypes.Normal AndAlso Not ouItem.FolderType = Fundamentals.Model.FileFolder.FolderTypes.MailArchive Then
                 NewEmailFolderButtonItem.Enabled = False
             End If
 
@@ -411,7 +411,7 @@ Namespace UserInterface.Forms
                 ' A shortcut can be deleted only if the user may manage shortcuts, the parent
                 ' object allows managing the file, and neither the shortcut nor its parent file is
                 ' locked.
-                DeleteButtonItem.Enabled = permissionOUShortCutManage AndAlso FileStatus.Object_CanManageFile(Common.MyApplication.Provider, ouItem.ParentType, ouItem.ParentId, True, Nothing) AndAlso Not ouItem.Locked AndAlso Not CheckParentFileIsLocked()
+                DeleteButtonItem.Enabled = permissionOUShortCutManage AndAlso Fundamentals.Model.FileStatus.Object_CanManageFile(Common.MyApplication.Provider, ouItem.ParentType, ouItem.ParentId, True, Nothing) AndAlso Not ouItem.Locked AndAlso Not CheckParentFileIsLocked()
             End If
 
             ' enable or disable buttons [PDF] and [PDFOptions] according to permission

@@ -94,7 +94,7 @@ Namespace UserInterface.Forms
 
             ' A letter merge source that is a spreadsheet does not leave here; it goes through the
             ' normal document checks below.
-            If ouItem.IsLetterMergeSource AndAlso Not ouItem.DocumentType = DocumentType.Spreadsheet Then
+            If ouItem.IsLetterMergeSource AndAlso Not ouItem.DocumentType = Fundamentals.Enums.DocumentType.Spreadsheet Then
                 CheckLetterMergeSource(ouItem)
                 ' Letter merge sources leave here, so the user-defined menu and the digital post
                 ' button at the end of this method are not updated for them.
@@ -154,13 +154,13 @@ Namespace UserInterface.Forms
                         DeleteButtonItem.Enabled = CommonFunctions.CheckDocumentDeletePermissions(ouItem) AndAlso Not ouItem.LockedOrParentFileLocked
                     Else
                         ' shortcutdocument, checking from shortcut was not used
-                        DeleteButtonItem.Enabled = CommonFunctions.CheckDocumentDeletePermissions(ouItem) AndAlso FileStatus.Object_CanManageFile(Common.MyApplication.Provider, ouItem.ParentType, ouItem.ParentId, True, Nothing)
+                        DeleteButtonItem.Enabled = CommonFunctions.CheckDocumentDeletePermissions(ouItem) AndAlso Fundamentals.Model.FileStatus.Object_CanManageFile(Common.MyApplication.Provider, ouItem.ParentType, ouItem.ParentId, True, Nothing)
 
                         ' A shortcut under a subordinate or all-files folder also needs the
                         ' manage-document right on that parent, on top of the manage-file right
                         ' above.
                         If ouItem.ParentType = NodeType.Subordinate OrElse ouItem.ParentType = NodeType.FolderForAllFiles Then 'if document is linked
-                            DeleteButtonItem.Enabled = DeleteButtonItem.Enabled AndAlso FileStatus.Object_CanManageDocument(Common.MyApplication.Provider, ouItem.ParentType, ouItem.ParentId, ouItem.ToNodeBase, True)
+                            DeleteButtonItem.Enabled = DeleteButtonItem.Enabled AndAlso Fundamentals.Model.FileStatus.Object_CanManageDocument(Common.MyApplication.Provider, ouItem.ParentType, ouItem.ParentId, ouItem.ToNodeBase, True)
                         End If
                         ' A shortcut cannot be deleted while the parent file is locked, even with
                         ' every permission.
@@ -436,7 +436,7 @@ Namespace UserInterface.Forms
                     canSendToOneDrive = canSendToOneDrive AndAlso Not ouItem.IsNativeDocument
                     canSendToOneDrive = canSendToOneDrive AndAlso Not ouItem.IsTemplateReference
                     canSendToOneDrive = canSendToOneDrive AndAlso Not ouItem.IsLinkedDocument
-                    canSendToOneDrive = canSendToOneDrive AndAlso Not ouItem.DocumentType = DocumentType.Template
+                    canSendToOneDrive = canSendToOneDrive AndAlso Not ouItem.DocumentType = Fundamentals.Enums.DocumentType.Template
                     canSendToOneDrive = canSendToOneDrive AndAlso Not ouItem.IsLetterMergeDocument
                     canSendToOneDrive = canSendToOneDrive AndAlso String.IsNullOrEmpty(ouItem.OneDriveId)
                     ' This needs a non-Nothing documentPermission with no daily mail exception, so

@@ -55,7 +55,7 @@ Partial Public Class GartaNiaExplorer
             If Microsoft.WindowsAPICodePack.Taskbar.TaskbarManager.IsPlatformSupported Then
                 If alertsCount > 0 Then
                     'Show remind icon in taskbar
-                    Dim alertIcon As Icon = Icon.FromHandle(My.Resources.Alarm_red_16x16.GetHicon)
+                    Dim alertIcon As System.Drawing.Icon = Icon.FromHandle(My.Resources.Alarm_red_16x16.GetHicon)
                     ' The overlay appears only when the count is above zero; zero or a negative
                     ' count clears it.
                     Microsoft.WindowsAPICodePack.Taskbar.TaskbarManager.Instance.SetOverlayIcon(alertIcon, String.Empty)

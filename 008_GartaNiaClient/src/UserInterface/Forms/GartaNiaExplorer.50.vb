@@ -305,7 +305,7 @@ Namespace UserInterface.Forms
                 fileId = OUItem.ParentId
             ElseIf OUItem.ParentType = NodeType.tFolderFolder Then
                 ' Filefolder or FolderFolder Document
-                Dim ff As FileFolder = FileFolder.LoadById(MyApplication.Provider, OUItem.ParentId, False)
+                Dim ff As GartaNia.Fundamentals.Model.FileFolder = Fundamentals.Model.FileFolder.LoadById(MyApplication.Provider, OUItem.ParentId, False)
                 If Not ff Is Nothing Then
                     fileId = ff.FileId
                 End If
@@ -340,7 +340,7 @@ Namespace UserInterface.Forms
             End If
 
             Dim MyAllowDR As Setting.SettingDropDownItemNew
-            Dim CastResult As Setting.DropDownValueNew = CType(Settings.AllSettings(Setting.SettingEnum.AllowDocumentRegistration).Value, Setting.DropDownValueNew)
+            Dim CastResult As Setting.DropDownValueNew = CType(GartaNia.Fundamentals.Model.Settings.AllSettings(Setting.SettingEnum.AllowDocumentRegistration).Value, Setting.DropDownValueNew)
             Dim Result As Boolean
             MyAllowDR = CastResult.Value(Setting.TypeSetting.User)
 

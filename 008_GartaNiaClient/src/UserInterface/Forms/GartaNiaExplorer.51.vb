@@ -119,9 +119,9 @@ Namespace UserInterface.Forms
                                     Exit For
                                 End If
                             Else
-                                parentAllowsSigning = FileStatus.Object_CanManageFile(MyApplication.Provider, item.ParentType, item.ParentId, True, Nothing)
+                                parentAllowsSigning = Fundamentals.Model.FileStatus.Object_CanManageFile(MyApplication.Provider, item.ParentType, item.ParentId, True, Nothing)
                                 If item.ParentType = NodeType.Project OrElse item.ParentType = NodeType.Agenda Then
-                                    parentAllowsSigning = parentAllowsSigning AndAlso FileStatus.Object_CanManageDocument(MyApplication.Provider, item.ParentType, item.ParentId, item.ToNodeBase, True)
+                                    parentAllowsSigning = parentAllowsSigning AndAlso Fundamentals.Model.FileStatus.Object_CanManageDocument(MyApplication.Provider, item.ParentType, item.ParentId, item.ToNodeBase, True)
                                 End If
                                 parentPermissions.Add(parentKey, parentAllowsSigning)
 
@@ -205,7 +205,7 @@ Namespace UserInterface.Forms
                         Not listItem.IsNativeDocument AndAlso
                         Not listItem.IsTemplateReference AndAlso
                         Not listItem.IsLinkedDocument AndAlso
-                        Not listItem.DocumentType = DocumentType.OneNote AndAlso
+                        Not listItem.DocumentType = Fundamentals.Enums.DocumentType.OneNote AndAlso
                         Not listItem.IsLetterMergeDocument AndAlso
                         String.IsNullOrEmpty(listItem.OneDriveId) AndAlso
                         PermissionCashe.HasPermissionByOuItemList(ouItemList, Fundamentals.Enums.Function.DocumentListVersionsViewAll) AndAlso
@@ -387,7 +387,7 @@ Namespace UserInterface.Forms
                         If notStandAloneProjectBaseFolderNotes Then
                             canManageDocument = (item.LockedOrParentFileLocked = False AndAlso
                                     CheckShortCutManagePermissions(item) AndAlso
-                                    FileStatus.Object_CanManageFile(MyApplication.Provider, item.ParentType, item.ParentId, True, Nothing))
+                                    Fundamentals.Model.FileStatus.Object_CanManageFile(MyApplication.Provider, item.ParentType, item.ParentId, True, Nothing))
                         Else
                             canManageDocument = CanDeleteOUItem(item, PermissionCashe.GetPermission(item))
                         End If

@@ -150,7 +150,7 @@ Namespace UserInterface.Forms
                                 ' Failures while walking a RibbonBar are logged and swallowed.
                                 ' Failures in the BaseItem branch have no Catch here and propagate
                                 ' after the Finally block runs.
-                                Log.LogException.LogFromClient(MyApplication.Provider, ex.ToString, True)
+                                Fundamentals.Model.Log.LogException.LogFromClient(MyApplication.Provider, ex.ToString, True)
                             End Try
                         End If
                     End With
@@ -266,9 +266,9 @@ Namespace UserInterface.Forms
                 If nodeBase.NodeType = NodeType.DocumentType OrElse nodeBase.NodeType = NodeType.DeregistrationTemplate Then
                     nodeType = NodeType.DocumentType
 
-                    If TypeOf nodeBase Is File Then
-                        Dim file As File
-                        file = TryCast(nodeBase, File)
+                    If TypeOf nodeBase Is Fundamentals.Model.File Then
+                        Dim file As Fundamentals.Model.File
+                        file = TryCast(nodeBase, Fundamentals.Model.File)
                         If file IsNot Nothing Then
                             typeId = file.FileTypeId
                         End If
@@ -276,9 +276,9 @@ Namespace UserInterface.Forms
                 ElseIf nodeBase.NodeType = NodeType.Document OrElse nodeBase.NodeType = NodeType.Form Then
                     nodeType = NodeType.Document
 
-                    If TypeOf nodeBase Is Document Then
-                        Dim document As Document
-                        document = TryCast(nodeBase, Document)
+                    If TypeOf nodeBase Is Fundamentals.Model.Document Then
+                        Dim document As Fundamentals.Model.Document
+                        document = TryCast(nodeBase, Fundamentals.Model.Document)
                         If document IsNot Nothing Then
                             typeId = document.DocumentTypeId
                         End If
@@ -417,7 +417,7 @@ Namespace UserInterface.Forms
             ' the previous node.
             If nodeType = NodeType.DocumentType OrElse nodeType = NodeType.Document Then
 
-                Dim userDefinedMenu As UserDefinedMenu
+                Dim userDefinedMenu As Fundamentals.Model.Menu.UserDefinedMenu
 
                 Try
                     ' If the shared provider fails, the lookup is retried once with a cloned

@@ -31,7 +31,7 @@ Namespace UserInterface.Forms
         ''' Copies the key bindings of the user-defined menu items onto the matching sub buttons
         ''' while the button is visible, and removes them otherwise.
         ''' </summary>
-        Private Sub UserDefinedOrgButtonItem_AddOrRemoveShortcutsToSubItems(menu As UserDefinedMenu, ByVal buttonWithUDM As GartaNiaRibbonButton, ByVal isVisibleButtonOrItsParent As Boolean)
+        Private Sub UserDefinedOrgButtonItem_AddOrRemoveShortcutsToSubItems(menu As GartaNia.Fundamentals.Model.Menu.UserDefinedMenu, ByVal buttonWithUDM As GartaNiaRibbonButton, ByVal isVisibleButtonOrItsParent As Boolean)
             If buttonWithUDM Is Nothing Then Exit Sub
 
             Dim s As String = String.Empty
@@ -265,7 +265,7 @@ Namespace UserInterface.Forms
                 ' The setting is read once and cached for the life of the form. A later change to
                 ' the setting takes effect only in a new explorer window.
                 If _IgnorePermissionsForShortcuts Is Nothing Then
-                    Dim sv = Settings.AllSettings(SettingEnum.ShowCrossreferenceFromShortcuts)
+                    Dim sv = GartaNia.Fundamentals.Model.Settings.AllSettings(SettingEnum.ShowCrossreferenceFromShortcuts)
                     Dim setting As SettingDropDownItemNew = DirectCast(sv.Value, DropDownValueNew).Value(TypeSetting.BaseSetting)
                     ' True only when the setting is
                     ' ShowCrossreferencesFromShortcuts_AccordingToUserPermissions. Every other
@@ -283,7 +283,7 @@ Namespace UserInterface.Forms
             End If
         End Sub
 
-        Private Sub ShowVersionButtonItemSetParameters(ByVal selectedOuItem As OU.OUItem, ByVal permission As Permission)
+        Private Sub ShowVersionButtonItemSetParameters(ByVal selectedOuItem As OU.OUItem, ByVal permission As ClientObjects.Permission)
             ' With no selection, or for an admin, the button becomes a plain single button.
             ' Because -1 is not above 0, it gets the latest draft version shortcut.
             If selectedOuItem Is Nothing OrElse Common.MyApplication.Provider.IsAdmin Then
@@ -320,7 +320,7 @@ Namespace UserInterface.Forms
             End If
         End Sub
 
-        Public Function HasViewPermissions(ByVal selectedOuItem As OU.OUItem, ByVal permission As Permission, ByRef canViewPublishVersion As Boolean, ByRef CanViewDraftVersion As Boolean) As Boolean
+        Public Function HasViewPermissions(ByVal selectedOuItem As OU.OUItem, ByVal permission As ClientObjects.Permission, ByRef canViewPublishVersion As Boolean, ByRef CanViewDraftVersion As Boolean) As Boolean
 
             Dim result As Boolean = False
 
@@ -521,7 +521,7 @@ Namespace UserInterface.Forms
         ''' <summary>If some OuItem has been seletced, then we need to get value and file number of currently selected item.
         ''' </summary>
         ''' <remarks>Bug 51587</remarks>
-        Private Sub OnOUTreeNodeChanged(nodeBase As NodeBase)
+        Private Sub OnOUTreeNodeChanged(nodeBase As GartaNia.Fundamentals.Model.Nodes.NodeBase)
             ' Node changes are ignored while the ribbon button lost-focus handler runs.
             If nodeBase Is Nothing OrElse GartaNiaRibbonButton.DebugGotLostFocusHandlerExecuting Then Exit Sub
             Dim ouItemTitle As String = String.Empty
@@ -537,7 +537,7 @@ Namespace UserInterface.Forms
                     ouItemTitle = nodeBase.Name
                 Case NodeType.FileFolder
                     ouItemTitle = nodeBase.Name
-                    Dim folderNode = TryCast(nodeBase, FileFolder)
+                    Dim folderNode = TryCast(nodeBase, GartaNia.Fundamentals.Model.Nodes.FileFolder)
                     If folderNode IsNot Nothing Then fileNumber = folderNode.FileNumber
             End Select
             ' A node without a title, including node types not listed above, keeps the previous
@@ -553,7 +553,7 @@ Namespace UserInterface.Forms
 
 
         Private Sub SetHeaderOfGartaNiaExplorer()
-            Dim sv As SettingValue = Settings.AllSettings(Setting.SettingEnum.SettingsField9)
+            Dim sv As SettingValue = GartaNia.Fundamentals.Model.Settings.AllSettings(Setting.SettingEnum.SettingsField9)
             Dim generalProjectSetting As StringValue = TryCast(sv.Value, StringValue)
             Dim projectSettingsValue As String = String.Empty
             If generalProjectSetting IsNot Nothing Then

@@ -18,8 +18,8 @@ Namespace UserInterface.Forms
     Partial Public Class GartaNiaExplorer
         Inherits GartaNia.Client.UserInterface.BaseClasses.FormBase
         Implements System.Windows.Forms.IMessageFilter
-        Implements GartaNia.Client.UserInterface.BaseClasses.IHiddableForm
-        Implements BaseClasses.IHotKeysDefinable
+        Implements IHiddableForm
+        Implements IHotKeysDefinable
 
         ''' <summary>
         ''' True when the marker file DEBUG_120419.txt exists, which turns on tracking of

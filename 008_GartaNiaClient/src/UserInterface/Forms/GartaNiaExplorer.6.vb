@@ -80,7 +80,7 @@ Namespace UserInterface.Forms
             'Checking for Permissions after checking object not Deleted.
             Select Case alertItem.EventNodeType
                 Case NodeType.Document
-                    Dim documentItem As Document = CType(notificationObject, Document)
+                    Dim documentItem As Fundamentals.Model.Document = CType(notificationObject, Fundamentals.Model.Document)
 
                     ' A deleted document is reported with who deleted it and when, and is not
                     ' opened. This check runs before CanViewDocument, so the deletion message
@@ -109,14 +109,14 @@ Namespace UserInterface.Forms
                         Return False
                     End If
 
-                    Dim reason As ActionModel.DocumentAction.ReasonForbiddenShow = GartaNia.Client.ActionModel.DocumentAction.CanViewDocument(CType(notificationObject, Document))
+                    Dim reason As ActionModel.DocumentAction.ReasonForbiddenShow = GartaNia.Client.ActionModel.DocumentAction.CanViewDocument(CType(notificationObject, Fundamentals.Model.Document))
                     Select Case reason
                         Case ActionModel.DocumentAction.ReasonForbiddenShow.Permission, ActionModel.DocumentAction.ReasonForbiddenShow.ConversationPermission
                             'nothing. CanViewDocument show message about that.
                         Case Else
                             ' For the other reasons the document is not opened, and
                             ' ShowMessageForNotAllowedDocument explains why.
-                            ShowMessageForNotAllowedDocument(CType(notificationObject, Document), reason)
+                            ShowMessageForNotAllowedDocument(CType(notificationObject, Fundamentals.Model.Document), reason)
                             Return False
                     End Select
 
@@ -127,12 +127,12 @@ Namespace UserInterface.Forms
                         Return False
                     End If
                 Case NodeType.Company, NodeType.Person
-                    Dim contactItem As Contact = CType(notificationObject, Contact)
+                    Dim contactItem As GartaNia.Fundamentals.Model.AddressBook.Contact = CType(notificationObject, GartaNia.Fundamentals.Model.AddressBook.Contact)
                     ' A contact needs ViewContact. LocateContact is also required when the
                     ' notification is not of locate type. A disabled contact additionally needs
                     ' ViewDisabledContact.
                     If (Not ActionModel.ContactAction.HasABPermission(contactItem.ContactTypeId, Function_AB.ViewContact) OrElse (Not notification.IsFolowTypeLocate AndAlso Not ActionModel.ContactAction.HasABPermission(contactItem.ContactTypeId, Function_AB.LocateContact)) OrElse (contactItem.Disabled AndAlso Not ActionModel.ContactAction.HasABPermission(contactItem.ContactTypeId, Function_AB.ViewDisabledContact))) Then
-                        MyApplication.MsgBoxCustom(GetLabel("@General_NoPermissionsToViewContactX", New String() {CType(notificationObject, Contact).DisplayName}), GetLabel("@General_GartaNia"), "", "", "", Nothing)
+                        MyApplication.MsgBoxCustom(GetLabel("@General_NoPermissionsToViewContactX", New String() {CType(notificationObject, GartaNia.Fundamentals.Model.AddressBook.Contact).DisplayName}), GetLabel("@General_GartaNia"), "", "", "", Nothing)
                         Return False
                     End If
 
@@ -161,7 +161,7 @@ Namespace UserInterface.Forms
                                 End If
 
                                 If (alertItem.EventNodeType = NodeType.Document) Then
-                                    Dim DocumentObject As Document = CType(notificationObject, Document)
+                                    Dim DocumentObject As Fundamentals.Model.Document = CType(notificationObject, Fundamentals.Model.Document)
 
                                     If DocumentObject IsNot Nothing Then
                                         Document_Edit(DocumentObject, GartaNia.Client.CommonFunctions.TemplateExplorer, My.Application.OfficeDocumentSleep, False, False, Nothing, True, False, Nothing, Client.UserInterface.Designer.NewModelFormDesignBase.OpenFormMode.loadcontact, False, False, Nothing, False)
@@ -184,9 +184,9 @@ Namespace UserInterface.Forms
                         End If
 
                     Case NodeType.Company, NodeType.Person
-                        If (Not CType(notificationObject, Contact) Is Nothing) Then
+                        If (Not CType(notificationObject, GartaNia.Fundamentals.Model.AddressBook.Contact) Is Nothing) Then
                             Try
-                                MyApplication.ExplorerManager.AB_LocateContact(CType(notificationObject, Contact))
+                                MyApplication.ExplorerManager.AB_LocateContact(CType(notificationObject, GartaNia.Fundamentals.Model.AddressBook.Contact))
 
                                 If GartaNia.Client.UserInterface.Designer.NewModelFormDesignBase.ActivateTabWithConversation Then
                                     If (alertItem.EventNodeType = NodeType.Person) Then

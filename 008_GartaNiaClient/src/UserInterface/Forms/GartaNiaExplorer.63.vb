@@ -337,7 +337,7 @@ Partial Public Class GartaNiaExplorer
         End Set
     End Property
 
-    Public Property NeedPerformCloseActions() As Boolean Implements IHiddableForm.NeedPerformCloseActions
+    Public Property NeedPerformCloseActions() As Boolean = True Implements IHiddableForm.NeedPerformCloseActions
 
     Public ReadOnly Property IsHiddenMode() As Boolean
         Get
@@ -384,20 +384,20 @@ Partial Public Class GartaNiaExplorer
     Private Property IsBeingClosed As Boolean
     Private Property IsBeingLoggedOut As Boolean
 
-    Public Property GlobalMenu As UserDefinedMenu
+    Public Property GlobalMenu As GartaNia.Fundamentals.Model.Menu.UserDefinedMenu
         Get
             ' The menu loads on first read. If nothing can be loaded, a new menu is created, so
             ' the getter never returns Nothing. Assigning Nothing forces a reload on the next
             ' read.
             If _GlobalMenu Is Nothing Then
-                _GlobalMenu = UserDefinedMenu.LoadGlobalMenu(GartaNia.Client.Common.MyApplication.Provider)
+                _GlobalMenu = Fundamentals.Model.Menu.UserDefinedMenu.LoadGlobalMenu(GartaNia.Client.Common.MyApplication.Provider)
                 If _GlobalMenu Is Nothing Then
-                    _GlobalMenu = UserDefinedMenu.Create(GartaNia.Client.Common.MyApplication.Provider)
+                    _GlobalMenu = Fundamentals.Model.Menu.UserDefinedMenu.Create(GartaNia.Client.Common.MyApplication.Provider)
                 End If
             End If
             Return _GlobalMenu
         End Get
-        Set(ByVal value As UserDefinedMenu)
+        Set(ByVal value As GartaNia.Fundamentals.Model.Menu.UserDefinedMenu)
             _GlobalMenu = value
         End Set
     End Property

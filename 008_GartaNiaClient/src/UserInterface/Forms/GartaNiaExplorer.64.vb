@@ -68,7 +68,6 @@ Namespace UserInterface.Forms
 
 #Region " variables "
 
-        Private _IgnoreAgendaCheckRibbonButtons As Boolean = False
 
         Public GartaniaDriveContentChanged As Boolean = True ' file folder sync between client and server is needed
         Private ReadOnly GartaniaDriveLockObject As Object = New Object
@@ -94,7 +93,7 @@ Namespace UserInterface.Forms
         ''' <summary>
         ''' The organisation tab is the starting value until another tab is used.
         ''' </summary>
-        Private _LastUsedTab As eTabItem = OrganisationTab
+        Private _LastUsedTab As DevComponents.DotNetBar.RibbonTabItem = OrganisationTab
 
 #Region " currently used ribbon bars "
 
@@ -109,15 +108,15 @@ Namespace UserInterface.Forms
         ''' Starts empty and is filled per dependence entry. A key can be added only once, so
         ''' repeated entries must update the existing value.
         ''' </summary>
-        Private GroupDependenceList As Dictionary(Of DependenceEntry, UseStatus) =
+        Friend GroupDependenceList As Dictionary(Of DependenceEntry, UseStatus) =
                                           New Dictionary(Of DependenceEntry, UseStatus)
 
 
-        Private LetterMailingListDependenceList As Dictionary(Of DependenceEntry, UseStatus) =
+        Friend LetterMailingListDependenceList As Dictionary(Of DependenceEntry, UseStatus) =
                                                        New _
                                                        Dictionary(Of DependenceEntry, UseStatus)
 
-        Private ContactDependenceList As Dictionary(Of DependenceEntry, Boolean) =
+        Friend ContactDependenceList As Dictionary(Of DependenceEntry, Boolean) =
                                              New Dictionary(Of DependenceEntry, Boolean)
 
         Private DefaultCompanyIcon As Image = My.Resources.company_16x16
@@ -139,7 +138,6 @@ Namespace UserInterface.Forms
 
         Private _AB_RefreshAllowed As Boolean = True
 
-        Private _NeedRecalcRibbonPanel As Boolean = False
 
         Private _AB_IsLocked As Boolean = False
 
@@ -216,7 +214,6 @@ Namespace UserInterface.Forms
 
         Private m_ManagerStyle As DevComponents.DotNetBar.eStyle = DevComponents.DotNetBar.eStyle.Office2010Silver
 
-        Private _TaskList_IsLocked As Boolean = False
 
         Private _IsNewDocumentButtonEnabled As Boolean = False
 
@@ -262,7 +259,7 @@ Namespace UserInterface.Forms
 
         Private RefreshTree As Boolean = True
 
-        Private MouseOutOfDNTimer As New Timer
+        Private MouseOutOfDNTimer As New System.Windows.Forms.Timer
 
         Public IsDnoLoaded As Boolean = False
 
@@ -319,25 +316,20 @@ Namespace UserInterface.Forms
         ''' </summary>
         ''' <value></value>
         ''' <remarks></remarks>
-        Private _NeedPerformCloseActions As Boolean = True
 
         ''' <summary>
         ''' True if the main Explorer form was shown.
         ''' </summary>
         ''' <remarks></remarks>
-        Private _ExplorerWasShown As Boolean = False
 
-        Private _IsLoaded As Boolean = False
 
         ''' <summary>
         '''   Set to true once explorer is about to close
         ''' </summary>
-        Private _IsBeingClosed As Boolean = False
 
         ''' <summary>
         ''' Indicates whether explorer is being logged out. Logging out is not same as closing.
         ''' </summary>
-        Private _IsBeingLoggedOut As Boolean = False
 
         Private _Identifier As String = String.Empty
 
@@ -368,7 +360,7 @@ Namespace UserInterface.Forms
 
             Me.Icon = Common.MyApplication.GetGartaNiaIcon
 
-            Settings.SharedProvider = Common.MyApplication.Provider
+            GartaNia.Fundamentals.Model.Settings.SharedProvider = Common.MyApplication.Provider
 
             Me.GartaNiaNotifyIcon = New GartaNiaNotifyIcon(components)
 
@@ -740,10 +732,10 @@ Namespace UserInterface.Forms
             ABSendRibbonBar.Visible = True
             ' Ribbon - Journal Panel
             JournalButtonItem.Visible =
-                CommonFunctions.GeneralPermission.HasPermission([Function].JournalFunction_IsJournalUsed)
+                CommonFunctions.GeneralPermission.HasPermission(Fundamentals.Enums.Function.JournalFunction_IsJournalUsed)
 
             AddressBookButtonItem.Visible =
-                CommonFunctions.GeneralPermission.HasPermission([Function].AddressBookFunction_IsAddressBookUsed)
+                CommonFunctions.GeneralPermission.HasPermission(Fundamentals.Enums.Function.AddressBookFunction_IsAddressBookUsed)
 
             ExternalPublishButtonItem.Visible = My.Application.License.HasModule(LicenseType.ModuleExternalPublishing) _
                                                 OrElse My.Application.License.HasModule(LicenseType.FileEmbedder) _
@@ -751,13 +743,13 @@ Namespace UserInterface.Forms
             ' The tab needs a licence for at least one of the three publishing modules and also
             ' the module permission. The button above needs only the licence.
             EPRibbonTabItem.Visible = ExternalPublishButtonItem.Visible AndAlso
-                CommonFunctions.GeneralPermission.HasPermission([Function].ModuleExternalPublishing_IsModuleExternalPublishingAllowed)
+                CommonFunctions.GeneralPermission.HasPermission(Fundamentals.Enums.Function.ModuleExternalPublishing_IsModuleExternalPublishingAllowed)
 
             EPButtonItem.Visible = EPRibbonTabItem.Visible
             ' Enabling depends on the licence and the upload permission, not on whether the tab is
             ' visible.
             EPMakeUnpublishedMarkedButtonItem.Enabled = ExternalPublishButtonItem.Visible AndAlso
-                CommonFunctions.GeneralPermission.HasPermission([Function].ModuleExternalPublishing_NewDocumentUploadPermitted)
+                CommonFunctions.GeneralPermission.HasPermission(Fundamentals.Enums.Function.ModuleExternalPublishing_NewDocumentUploadPermitted)
 
             'Ribbon - File Panel
             NewFormFolderButtonItem.Visible = True
@@ -795,7 +787,7 @@ Namespace UserInterface.Forms
             End If
 
             'remove Edit HD button only
-            If Not CommonFunctions.GeneralPermission.HasPermission([Function].SystemFunction_IsAdmin) Then
+            If Not CommonFunctions.GeneralPermission.HasPermission(Fundamentals.Enums.Function.SystemFunction_IsAdmin) Then
                 SeparatorItemContainer3.Visible = False
                 EditHDLabelItem.Visible = False
                 EditHDItemContainer.Visible = False

@@ -43,13 +43,13 @@ Namespace UserInterface.Forms
             StartButton.Expanded = False
         End If
 
-        Dim doc As Document = Nothing
+        Dim doc As Fundamentals.Model.Document = Nothing
 
         ' Only documents are loaded up front. Daily mail that is not journalized, and agenda
         ' documents without a file, are sent to their own locators, and the method then returns
         ' False.
         If nodeType = NodeType.Document OrElse nodeType = NodeType.DailyMailDocument Then
-            doc = Document.LoadById(Common.MyApplication.Provider, id, False, False, False, False, False, False, False)
+            doc = Fundamentals.Model.Document.LoadById(Common.MyApplication.Provider, id, False, False, False, False, False, False, False)
 
             If doc Is Nothing Then Return False
 
@@ -306,10 +306,10 @@ Namespace UserInterface.Forms
 
         Dim dropNode As NodeBase
         If treeNode IsNot Nothing Then
-            If TypeOf (treeNode.Tag) Is File Then
-                dropNode = DirectCast(treeNode.Tag, File)
-            ElseIf TypeOf (treeNode.Tag) Is FileFolder Then
-                dropNode = DirectCast(treeNode.Tag, FileFolder)
+            If TypeOf (treeNode.Tag) Is Fundamentals.Model.File Then
+                dropNode = DirectCast(treeNode.Tag, Fundamentals.Model.File)
+            ElseIf TypeOf (treeNode.Tag) Is GartaNia.Fundamentals.Model.Nodes.FileFolder Then
+                dropNode = DirectCast(treeNode.Tag, GartaNia.Fundamentals.Model.Nodes.FileFolder)
             End If
 
             If dropNode Is Nothing Then

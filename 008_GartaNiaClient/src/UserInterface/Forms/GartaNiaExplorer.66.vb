@@ -554,10 +554,10 @@ Partial Public Class GartaNiaExplorer
         ' a start page exists.
         If FavouriteTabsHolder IsNot Nothing AndAlso FavouriteTabsHolder.Visible AndAlso FavouriteTabsHolder.MRUPosition = 0 AndAlso Me.StartUpPage IsNot Nothing Then
             If Me.StartUpPage.ViewButton_Documents.Displayed Then
-                MyApplication.ShowFeatureAd(Feature.FeatureEnum.Carousel_Viewbuttons_Documents, Me.StartUpPage.ViewButton_Documents, MyApplication.ExplorerManager.GetGartaniaExplorerForm)
+                MyApplication.ShowFeatureAd(Fundamentals.Model.Feature.FeatureEnum.Carousel_Viewbuttons_Documents, Me.StartUpPage.ViewButton_Documents, MyApplication.ExplorerManager.GetGartaniaExplorerForm)
             End If
             If Me.StartUpPage.PreviewPanelButtonItem.Displayed Then
-                MyApplication.ShowFeatureAd(Feature.FeatureEnum.Preview_Panel_item, Me.StartUpPage.PreviewPanelButtonItem, MyApplication.ExplorerManager.GetGartaniaExplorerForm)
+                MyApplication.ShowFeatureAd(Fundamentals.Model.Feature.FeatureEnum.Preview_Panel_item, Me.StartUpPage.PreviewPanelButtonItem, MyApplication.ExplorerManager.GetGartaniaExplorerForm)
 
                 If Me.StartUpPage.PreviewPanelButtonItem.Displayed AndAlso Me.StartUpPage.MostRecentlyUsedFile.Files IsNot Nothing AndAlso Me.StartUpPage.MostRecentlyUsedFile.Files.Count > 0 Then
 
@@ -565,28 +565,28 @@ Partial Public Class GartaNiaExplorer
                     ' coordinates. A 1x1 rectangle there anchors the tip.
                     Dim fileNodePosition As Point = Me.StartUpPage.MostRecentlyUsedFile.PointToScreen(New Point(20, 40))
                     Dim fileRectangle As New Rectangle(fileNodePosition.X, fileNodePosition.Y, 1, 1)
-                    MyApplication.ShowFeatureAd(Feature.FeatureEnum.Last_used_elements, fileRectangle, MyApplication.ExplorerManager.GetGartaniaExplorerForm)
+                    MyApplication.ShowFeatureAd(Fundamentals.Model.Feature.FeatureEnum.Last_used_elements, fileRectangle, MyApplication.ExplorerManager.GetGartaniaExplorerForm)
                 End If
             End If
 
         End If
 
         If SigningRibbonTabItem IsNot Nothing AndAlso SigningRibbonTabItem.Visible Then
-            MyApplication.ShowFeatureAd(Feature.FeatureEnum.Signing_Ribbon_TabItem, Me.SigningRibbonTabItem, MyApplication.ExplorerManager.GetGartaniaExplorerForm)
+            MyApplication.ShowFeatureAd(Fundamentals.Model.Feature.FeatureEnum.Signing_Ribbon_TabItem, Me.SigningRibbonTabItem, MyApplication.ExplorerManager.GetGartaniaExplorerForm)
         End If
 
         If OneDriveRibbonTabItem IsNot Nothing AndAlso OneDriveRibbonTabItem.Visible Then
-            MyApplication.ShowFeatureAd(Feature.FeatureEnum.OneDrive_Ribbon_TabItem, Me.OneDriveRibbonTabItem, MyApplication.ExplorerManager.GetGartaniaExplorerForm)
+            MyApplication.ShowFeatureAd(Fundamentals.Model.Feature.FeatureEnum.OneDrive_Ribbon_TabItem, Me.OneDriveRibbonTabItem, MyApplication.ExplorerManager.GetGartaniaExplorerForm)
         End If
 
-        MyApplication.ShowFeatureAd(Feature.FeatureEnum.Settings_UserBalloon, ButtonUserBasicSettings, Me)
-        MyApplication.ShowFeatureAd(Feature.FeatureEnum.Sign_Out_UserBalloon, ButtonUserBasicSettings, Me)
+        MyApplication.ShowFeatureAd(Fundamentals.Model.Feature.FeatureEnum.Settings_UserBalloon, ButtonUserBasicSettings, Me)
+        MyApplication.ShowFeatureAd(Fundamentals.Model.Feature.FeatureEnum.Sign_Out_UserBalloon, ButtonUserBasicSettings, Me)
 
-        MyApplication.ShowFeatureAd(Feature.FeatureEnum.Change_style, buttonChangeStyle, Me)
+        MyApplication.ShowFeatureAd(Fundamentals.Model.Feature.FeatureEnum.Change_style, buttonChangeStyle, Me)
 
-        MyApplication.ShowFeatureAd(Feature.FeatureEnum.Lock_View_Bar, Me.ShowHideViewBarPictureBox, Me)
+        MyApplication.ShowFeatureAd(Fundamentals.Model.Feature.FeatureEnum.Lock_View_Bar, Me.ShowHideViewBarPictureBox, Me)
 
-        MyApplication.ShowFeatureAd(Feature.FeatureEnum.Show_Version, Me.VersionsButtonItem, Me)
+        MyApplication.ShowFeatureAd(Fundamentals.Model.Feature.FeatureEnum.Show_Version, Me.VersionsButtonItem, Me)
 
         ' The workers start on this path too, so both paths of Shown start them.
         AlertWorkerStart()

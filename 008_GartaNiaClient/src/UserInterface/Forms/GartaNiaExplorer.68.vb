@@ -337,8 +337,8 @@ Namespace UserInterface.Forms
         ''' DocumentLight items are returned, and the result is an empty list, never Nothing, when
         ''' no source applies.
         ''' </summary>
-        Public Function GetSelectedDocuments() As GartaNiaObjectList(Of OUItem)
-            Dim selectedDocuments As New GartaNiaObjectList(Of OUItem)
+        Public Function GetSelectedDocuments() As Fundamentals.Model.GartaNiaObjectList(Of OUItem)
+            Dim selectedDocuments As New Fundamentals.Model.GartaNiaObjectList(Of OUItem)
 
             If Me.MediaExplorer IsNot Nothing AndAlso Me.MediaExplorer.Visible Then
                 For Each item As OUItem In Me.MediaExplorer.SelectedItems
@@ -417,8 +417,8 @@ Namespace UserInterface.Forms
         ''' A focused tree with a file node wins. Otherwise every selected item must be File or
         ''' FileLight; a mixed selection gives an empty list.
         ''' </summary>
-        Public Function GetSelectedFiles() As GartaNiaObjectList(Of Fundamentals.Model.Nodes.File)
-            Dim selectedFiles As New GartaNiaObjectList(Of Fundamentals.Model.Nodes.File)
+        Public Function GetSelectedFiles() As Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.Nodes.File)
+            Dim selectedFiles As New Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.Nodes.File)
 
             If OUTree IsNot Nothing AndAlso OUTree.Visible AndAlso OUTree.Focused _
                    AndAlso OUTree.SelectedNode IsNot Nothing Then

@@ -211,8 +211,8 @@ Partial Public Class GartaNiaExplorer
             If foundMatchingChild = False Then
                 ' Under a daily mail e-mail node, the double-clicked item itself is passed as the
                 ' child list instead of being fetched.
-                If (DirectCast(Me.OUTree.SelectedNode.Tag, NodeBase)).NodeType = NodeType.DailyMailEmail Then
-                    Me.OUTree.UpdateChildNodes(Me.OUTree.SelectedNode, True, True, New Fundamentals.Model.GartaNiaObjectList(Of NodeBase)(New NodeBase() {OUItem.ToNodeBase}), True, Nothing)
+                If (DirectCast(Me.OUTree.SelectedNode.Tag, Fundamentals.Model.Nodes.NodeBase)).NodeType = NodeType.DailyMailEmail Then
+                    Me.OUTree.UpdateChildNodes(Me.OUTree.SelectedNode, True, True, New Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.Nodes.NodeBase)(New Fundamentals.Model.Nodes.NodeBase() {OUItem.ToNodeBase}), True, Nothing)
                 Else
                     Me.OUTree.UpdateChildNodes(Me.OUTree.SelectedNode, True, True, Nothing, False, Nothing)
                 End If
@@ -230,8 +230,8 @@ Partial Public Class GartaNiaExplorer
 
     Private Function CompareNodeAndOUItem(ByVal node As DevComponents.AdvTree.Node, ByVal item As OUItem) As Boolean
         If node Is Nothing OrElse node.Tag Is Nothing OrElse item Is Nothing Then Return False
-        If TypeOf node.Tag Is NodeBase Then
-            Dim sourceNode As NodeBase = DirectCast(node.Tag, NodeBase)
+        If TypeOf node.Tag Is Fundamentals.Model.Nodes.NodeBase Then
+            Dim sourceNode As Fundamentals.Model.Nodes.NodeBase = DirectCast(node.Tag, Fundamentals.Model.Nodes.NodeBase)
             ' A node matches only when both the Id and the type agree, so equal Ids of different
             ' node types never match.
             Return (sourceNode.Id = item.Id AndAlso sourceNode.NodeType = item.Type)
@@ -245,7 +245,7 @@ Partial Public Class GartaNiaExplorer
     ''' Builds a create action for a new item under parentNode and runs it. It returns without doing
     ''' anything when parentNode is Nothing or the job is not listed below.
     ''' </summary>
-    Public Sub CreateNewOrganizationItem(ByVal parentNode As NodeBase, ByVal job As Fundamentals.Enums.Job, ByVal explorer As BaseClasses.ExplorerBase, Optional ByVal actionId As Int32 = Nothing, Optional ByVal openerType As Client.ActionModel.Action.OpenerType = 0)
+    Public Sub CreateNewOrganizationItem(ByVal parentNode As GartaNia.Fundamentals.Model.Nodes.NodeBase, ByVal job As Fundamentals.Enums.Job, ByVal explorer As BaseClasses.ExplorerBase, Optional ByVal actionId As Int32 = Nothing, Optional ByVal openerType As Client.ActionModel.Action.OpenerType = 0)
         If parentNode Is Nothing Then Return
         Dim actionBase As Client.ActionModel.ActionBase
         Select Case job
@@ -284,9 +284,9 @@ Partial Public Class GartaNiaExplorer
         actionBase.ParentId = parentNode.Parent
         actionBase.ParentType = parentNode.ParentNodeType
         ' Folder data is copied only for FileFolder parents.
-        If TypeOf parentNode Is FileFolder Then
-            actionBase.HasChildDocuments = DirectCast(parentNode, FileFolder).HasChildDocuments
-            actionBase.FolderType = DirectCast(parentNode, FileFolder).FolderType
+        If TypeOf parentNode Is GartaNia.Fundamentals.Model.Nodes.FileFolder Then
+            actionBase.HasChildDocuments = DirectCast(parentNode, GartaNia.Fundamentals.Model.Nodes.FileFolder).HasChildDocuments
+            actionBase.FolderType = DirectCast(parentNode, GartaNia.Fundamentals.Model.Nodes.FileFolder).FolderType
         End If
 
 
@@ -326,18 +326,18 @@ Partial Public Class GartaNiaExplorer
     Private Sub OUCreateButtonItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles OUCreateButtonItem.Click
         ' These handlers cast the Tag of the selected tree node directly. Only
         ' FolderCreateButton_Click checks for a missing selection.
-        CreateNewOrganizationItem(DirectCast(OUTree.SelectedNode.Tag, NodeBase), Fundamentals.Enums.Job.OUCreate, CurrentExplorer)
+        CreateNewOrganizationItem(DirectCast(OUTree.SelectedNode.Tag, Fundamentals.Model.Nodes.NodeBase), Fundamentals.Enums.Job.OUCreate, CurrentExplorer)
     End Sub
 
     Private Sub FileCreateButtonItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles FileCreateButtonItem.Click
-        CreateNewOrganizationItem(DirectCast(OUTree.SelectedNode.Tag, NodeBase), Fundamentals.Enums.Job.FileCreate, CurrentExplorer)
+        CreateNewOrganizationItem(DirectCast(OUTree.SelectedNode.Tag, Fundamentals.Model.Nodes.NodeBase), Fundamentals.Enums.Job.FileCreate, CurrentExplorer)
     End Sub
 
     Private Sub FileShortCutCreateButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles FileShortCutCreateButton.Click
         ' A shortcut is created only after the shortcut permission check on the selected node
         ' passes.
         If ShortcutManageCheckPermissionForOUTreeSelectedNode() Then
-            CreateNewOrganizationItem(DirectCast(OUTree.SelectedNode.Tag, NodeBase), Fundamentals.Enums.Job.CreateShortCutForFile, CurrentExplorer)
+            CreateNewOrganizationItem(DirectCast(OUTree.SelectedNode.Tag, Fundamentals.Model.Nodes.NodeBase), Fundamentals.Enums.Job.CreateShortCutForFile, CurrentExplorer)
         End If
     End Sub
 
@@ -345,7 +345,7 @@ Partial Public Class GartaNiaExplorer
         If OUTree.SelectedNode Is Nothing Then
             Return
         End If
-        Dim node As NodeBase = TryCast(OUTree.SelectedNode.Tag, NodeBase)
+        Dim node As Fundamentals.Model.Nodes.NodeBase = TryCast(OUTree.SelectedNode.Tag, Fundamentals.Model.Nodes.NodeBase)
         ' Organisation and OU nodes get an OU folder. All other nodes get a file folder.
         If node.NodeType = NodeType.organisation_org OrElse node.NodeType = NodeType.file_ou Then
             CreateNewOrganizationItem(node, Fundamentals.Enums.Job.OuFolderCreate, CurrentExplorer)
@@ -356,32 +356,32 @@ Partial Public Class GartaNiaExplorer
     End Sub
 
     Private Sub UploadEmailButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles UploadEmailButton.Click
-        CreateNewOrganizationItem(DirectCast(OUTree.SelectedNode.Tag, NodeBase), Fundamentals.Enums.Job.Create_Document_EMail, CurrentExplorer)
+        CreateNewOrganizationItem(DirectCast(OUTree.SelectedNode.Tag, Fundamentals.Model.Nodes.NodeBase), Fundamentals.Enums.Job.Create_Document_EMail, CurrentExplorer)
     End Sub
 
     Private Sub CreateAgendaItemButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CreateAgendaItemButton.Click
-        CreateNewOrganizationItem(DirectCast(OUTree.SelectedNode.Tag, NodeBase), Fundamentals.Enums.Job.Create_Agenda_Item, CurrentExplorer)
+        CreateNewOrganizationItem(DirectCast(OUTree.SelectedNode.Tag, Fundamentals.Model.Nodes.NodeBase), Fundamentals.Enums.Job.Create_Agenda_Item, CurrentExplorer)
     End Sub
 
     Private Sub UploadDocumentButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles UploadDocumentButton.Click
-        CreateNewOrganizationItem(DirectCast(OUTree.SelectedNode.Tag, NodeBase), Fundamentals.Enums.Job.CreateDocumentConfirm, CurrentExplorer)
+        CreateNewOrganizationItem(DirectCast(OUTree.SelectedNode.Tag, Fundamentals.Model.Nodes.NodeBase), Fundamentals.Enums.Job.CreateDocumentConfirm, CurrentExplorer)
     End Sub
 
     Private Sub CreateLetterMergeDocumentButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles CreateLetterMergeDocumentButton.Click
-        CreateNewOrganizationItem(DirectCast(OUTree.SelectedNode.Tag, NodeBase), Fundamentals.Enums.Job.CreateDocumentLetterMergeDocument, CurrentExplorer)
+        CreateNewOrganizationItem(DirectCast(OUTree.SelectedNode.Tag, Fundamentals.Model.Nodes.NodeBase), Fundamentals.Enums.Job.CreateDocumentLetterMergeDocument, CurrentExplorer)
     End Sub
 
     Private Sub DocumentFromTemplateButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DocumentFromTemplateButton.Click
         ' The action runs only when the button has no sub-items. With sub-items, clicking the
         ' button itself does nothing here.
         If DocumentFromTemplateButton.SubItems.Count = 0 Then
-            CreateNewOrganizationItem(DirectCast(OUTree.SelectedNode.Tag, NodeBase), Fundamentals.Enums.Job.CreateDocumentFromTemplate, CurrentExplorer)
+            CreateNewOrganizationItem(DirectCast(OUTree.SelectedNode.Tag, Fundamentals.Model.Nodes.NodeBase), Fundamentals.Enums.Job.CreateDocumentFromTemplate, CurrentExplorer)
         End If
     End Sub
 
     Private Sub DocumentShortCutButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DocumentShortCutButton.Click
         If ShortcutManageCheckPermissionForOUTreeSelectedNode() Then
-            CreateNewOrganizationItem(DirectCast(OUTree.SelectedNode.Tag, NodeBase), Fundamentals.Enums.Job.CreateShortCutForDocument, CurrentExplorer)
+            CreateNewOrganizationItem(DirectCast(OUTree.SelectedNode.Tag, Fundamentals.Model.Nodes.NodeBase), Fundamentals.Enums.Job.CreateShortCutForDocument, CurrentExplorer)
         End If
     End Sub
 
@@ -389,32 +389,32 @@ Partial Public Class GartaNiaExplorer
         ' The action runs only when the button has no sub-items. With sub-items, clicking the
         ' button itself does nothing here.
         If DocumentRegistrationButtonItem.SubItems.Count = 0 Then
-            CreateNewOrganizationItem(DirectCast(OUTree.SelectedNode.Tag, NodeBase), Fundamentals.Enums.Job.DocumentCreateScratch, CurrentExplorer)
+            CreateNewOrganizationItem(DirectCast(OUTree.SelectedNode.Tag, Fundamentals.Model.Nodes.NodeBase), Fundamentals.Enums.Job.DocumentCreateScratch, CurrentExplorer)
         End If
     End Sub
 
     Private Sub ComposePDFButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComposePdfButtonItem.Click
-        CreateNewOrganizationItem(DirectCast(OUTree.SelectedNode.Tag, NodeBase), Fundamentals.Enums.Job.CreateDocumentImportPDF, CurrentExplorer)
+        CreateNewOrganizationItem(DirectCast(OUTree.SelectedNode.Tag, Fundamentals.Model.Nodes.NodeBase), Fundamentals.Enums.Job.CreateDocumentImportPDF, CurrentExplorer)
     End Sub
 
     Private Sub NewFormFolderButtonItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles NewFormFolderButtonItem.Click
-        CreateNewOrganizationItem(DirectCast(OUTree.SelectedNode.Tag, NodeBase), Fundamentals.Enums.Job.CreateFormFolder, CurrentExplorer)
+        CreateNewOrganizationItem(DirectCast(OUTree.SelectedNode.Tag, Fundamentals.Model.Nodes.NodeBase), Fundamentals.Enums.Job.CreateFormFolder, CurrentExplorer)
     End Sub
 
     Private Sub NewMediaFolderButtonItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles NewMediaFolderButtonItem.Click
-        CreateNewOrganizationItem(DirectCast(OUTree.SelectedNode.Tag, NodeBase), Fundamentals.Enums.Job.MediaExplorerFolderCreate, CurrentExplorer)
+        CreateNewOrganizationItem(DirectCast(OUTree.SelectedNode.Tag, Fundamentals.Model.Nodes.NodeBase), Fundamentals.Enums.Job.MediaExplorerFolderCreate, CurrentExplorer)
     End Sub
 
     Private Sub NewEmailFolderButtonItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles NewEmailFolderButtonItem.Click
-        CreateNewOrganizationItem(DirectCast(OUTree.SelectedNode.Tag, NodeBase), Fundamentals.Enums.Job.MailExplorerFolderCreate, CurrentExplorer)
+        CreateNewOrganizationItem(DirectCast(OUTree.SelectedNode.Tag, Fundamentals.Model.Nodes.NodeBase), Fundamentals.Enums.Job.MailExplorerFolderCreate, CurrentExplorer)
     End Sub
 
     Private Sub NewAgendaFolderButtonItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles NewAgendaFolderButtonItem.Click
-        CreateNewOrganizationItem(DirectCast(OUTree.SelectedNode.Tag, NodeBase), Fundamentals.Enums.Job.FileCreateAgenda_folder, CurrentExplorer)
+        CreateNewOrganizationItem(DirectCast(OUTree.SelectedNode.Tag, Fundamentals.Model.Nodes.NodeBase), Fundamentals.Enums.Job.FileCreateAgenda_folder, CurrentExplorer)
     End Sub
 
     Private Sub LinkedDocumentButtonItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles LinkedDocumentButtonItem.Click
-        CreateNewOrganizationItem(DirectCast(OUTree.SelectedNode.Tag, NodeBase), Fundamentals.Enums.Job.CreateLinkedDocument, CurrentExplorer)
+        CreateNewOrganizationItem(DirectCast(OUTree.SelectedNode.Tag, Fundamentals.Model.Nodes.NodeBase), Fundamentals.Enums.Job.CreateLinkedDocument, CurrentExplorer)
     End Sub
 #End Region
 

@@ -237,7 +237,7 @@ Partial Public Class GartaNiaExplorer
         End Try
     End Sub
     Private Sub SelectAlertTimer_Tick(sender As Object, e As EventArgs)
-        Dim selectTimer As Timer = TryCast(sender, Timer)
+        Dim selectTimer As System.Windows.Forms.Timer = TryCast(sender, System.Windows.Forms.Timer)
         If (selectTimer IsNot Nothing) Then
             selectTimer.Stop()
 
@@ -298,7 +298,7 @@ Partial Public Class GartaNiaExplorer
 
 #Region "GartaniaDrive folder"
     Private WithEvents GartaniaDriveFolderWatcher As FileSystemWatcher
-    Private WithEvents GartaniaDriveTimer As Timer
+    Private WithEvents GartaniaDriveTimer As System.Windows.Forms.Timer
 
     ''' <summary>
     ''' Created on first use, so callers always get a list.
@@ -347,7 +347,7 @@ Partial Public Class GartaNiaExplorer
             End Try
             Result = False
         Catch ex As Exception
-            Log.LogException.LogFromClient(Common.MyApplication.Provider, ex.ToString, True)
+            Fundamentals.Model.Log.LogException.LogFromClient(Common.MyApplication.Provider, ex.ToString, True)
             Result = False
         End Try
 
@@ -406,7 +406,7 @@ Partial Public Class GartaNiaExplorer
                     Catch
                     End Try
                 Catch ex As Exception
-                    Log.LogException.LogFromClient(Common.MyApplication.Provider, ex.ToString, True)
+                    Fundamentals.Model.Log.LogException.LogFromClient(Common.MyApplication.Provider, ex.ToString, True)
                 End Try
             End If
         End If

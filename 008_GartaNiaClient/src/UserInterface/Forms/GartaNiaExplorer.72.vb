@@ -29,11 +29,11 @@ Namespace UserInterface.Forms
 #Region "Base class overridable events"
 
 
-    Public Overrides Sub UpdateAfterCheckIn(ByVal document As Document)
+    Public Overrides Sub UpdateAfterCheckIn(ByVal document As GartaNia.Fundamentals.Model.Document)
         If document Is Nothing Then Exit Sub
         ' Decisions are pushed to every open agenda view. Other documents only reach the agenda
         ' explorer when they belong to an agenda item.
-        If document.Type = DocumentType.AGENDA_DECISION Then
+        If document.Type = Fundamentals.Enums.DocumentType.AGENDA_DECISION Then
             If IsAgendaExplorerActive Then
                 AgendaExplorer.UpdateAfterCheckIn(document)
             End If
@@ -102,8 +102,8 @@ Namespace UserInterface.Forms
                 If OUTree.SelectedNode IsNot Nothing AndAlso
                       Not OUTree.NodeIsSearchResult Then
                     If document.ParentType = NodeType.FileFolder Then
-                        Dim ff = FileFolder.LoadById(My.MyApplication.Provider, document.ParentId, False)
-                        If ff IsNot Nothing AndAlso ff.FolderType = FileFolder.FolderTypes.Media AndAlso MediaExplorer IsNot Nothing AndAlso MediaExplorer.Visible Then
+                        Dim ff = Fundamentals.Model.FileFolder.LoadById(My.MyApplication.Provider, document.ParentId, False)
+                        If ff IsNot Nothing AndAlso ff.FolderType = Fundamentals.Model.FileFolder.FolderTypes.Media AndAlso MediaExplorer IsNot Nothing AndAlso MediaExplorer.Visible Then
                             ' -1 tells RefreshItem that the document has no latest version.
                             ' Otherwise the major and minor version numbers are passed.
                             Dim counter As Integer = -1
@@ -214,7 +214,7 @@ Namespace UserInterface.Forms
         End If
     End Sub
 
-    Public Sub UpdateAfterCreate(ByVal document As Document)
+    Public Sub UpdateAfterCreate(ByVal document As GartaNia.Fundamentals.Model.Document)
         CheckRibbon()
     End Sub
 

@@ -104,7 +104,7 @@ Partial Public Class GartaNiaExplorer
                 ' must stay first in the OrElse chain. Otherwise HasPermission would be called on
                 ' Nothing.
                 If skipPermissionCheck _
-                    OrElse (OUItem.FileId > 0 AndAlso Not OUItem.Locked AndAlso itemPermission.HasPermission(Fundamentals.Enums.Function.DocumentCheckOut)) _
+                    OrElse (OUItem.FileId > 0 AndAlso Not OUItem.Locked AndAlso itemPermission.HasPermission(Fundamentals.Enums.Function.Document_CheckOut)) _
                     OrElse (OUItem.FileId <= 0 AndAlso Not OUItem.Locked AndAlso (Fundamentals.Model.Setting.Values.GetUseTemplateRolePermissionsAction() OrElse itemPermission.HasPermission(Fundamentals.Enums.Function.AddSectionAtAnyLevel))) Then
 
                     Dim documentAction As New DocumentAction(Nothing)
@@ -437,7 +437,7 @@ Partial Public Class GartaNiaExplorer
 
             ' Agenda items are governed by agenda rules when they are templates or the agenda
             ' explorer is active.
-            Dim isParentFileLockForAgenda As Boolean = OUItem.AgendaItemId > 0 AndAlso (OUItem.FileId <= 0 OrElse MyApplication.ExplorerManager.IsAgendaExplorerActive)
+            Dim isParentFileLockForAgenda As Boolean = OUItem.AgendaItemId > 0 AndAlso (OUItem.FileId <= 0 OrElse Common.MyApplication.ExplorerManager.IsAgendaExplorerActive)
             Dim canEdit As Boolean = False
             ' Write-protected documents never get the edit button, whatever the permissions.
             If Not doc.IsWriteProtected Then
@@ -460,7 +460,7 @@ Partial Public Class GartaNiaExplorer
                     Else
                         ' For ordinary documents, every listed condition must hold, including not
                         ' being held by another user.
-                        canEdit = Not doc.IsLinkedDocument AndAlso Not doc.IsNative AndAlso Not IsCheckedOutFromMe AndAlso itemPermission.HasPermission(Fundamentals.Enums.Function.DocumentCheckOut) AndAlso Not doc.ReadOnlyExtension AndAlso Not doc.ParentFileIsLocked AndAlso Not doc.Locked
+                        canEdit = Not doc.IsLinkedDocument AndAlso Not doc.IsNative AndAlso Not IsCheckedOutFromMe AndAlso itemPermission.HasPermission(Fundamentals.Enums.Function.Document_CheckOut) AndAlso Not doc.ReadOnlyExtension AndAlso Not doc.ParentFileIsLocked AndAlso Not doc.Locked
                     End If
                 End If
             End If
@@ -601,13 +601,13 @@ Partial Public Class GartaNiaExplorer
         ' The minimized state is never stored, so the saved state stays the last normal or
         ' maximized one.
         If WindowState <> FormWindowState.Minimized Then
-            MyApplication.ApplicationUserPreferences.GartaNiaWindowState = WindowState.ToFundamentalsState()
+            Common.MyApplication.ApplicationUserPreferences.GartaNiaWindowState = WindowState.ToFundamentalsState()
         End If
         ' Size is stored only in the Normal state, so maximized dimensions never overwrite the
         ' restorable size.
         If WindowState = FormWindowState.Normal Then
-            MyApplication.ApplicationUserPreferences.GartaNiaWidth = Width
-            MyApplication.ApplicationUserPreferences.GartaNiaHeight = Height
+            Common.MyApplication.ApplicationUserPreferences.GartaNiaWidth = Width
+            Common.MyApplication.ApplicationUserPreferences.GartaNiaHeight = Height
         End If
 
     End Sub
@@ -673,7 +673,7 @@ Partial Public Class GartaNiaExplorer
         End If
 
         'prevent dialog overlap (e.g multifeature online)
-        MyApplication.CloseFeatureAd()
+        Common.MyApplication.CloseFeatureAd()
 
     End Sub
 
@@ -687,10 +687,10 @@ Partial Public Class GartaNiaExplorer
             ' The address book feature ad is anchored to the permissions bar, so it is shown only
             ' while that bar is visible.
             If ABPermissionsRibbonBar.Visible Then
-                MyApplication.ShowFeatureAd(Fundamentals.Model.Feature.FeatureEnum.Module_AddressBook, ABPermissionsRibbonBar, Me)
+                Common.MyApplication.ShowFeatureAd(Fundamentals.Model.Feature.FeatureEnum.Module_AddressBook, ABPermissionsRibbonBar, Me)
             End If
         Else 'right away
-            MyApplication.CloseFeatureAd()
+            Common.MyApplication.CloseFeatureAd()
         End If
 
     End Sub

@@ -79,8 +79,8 @@ Partial Public Class GartaNiaExplorer
 	''' </summary>
 	Public Sub UserStart()
 		Try
-			UserCache.Clear()
-			UserCache.UserInformationCache.Clear()
+			Gartania.CacheHelperFunctions.UserCache.Clear()
+			Gartania.CacheHelperFunctions.UserCache.UserInformationCache.Clear()
 		Catch
 		End Try
 		' The loop never ends, so a running worker is reused and repeated calls only clear the
@@ -97,8 +97,8 @@ Partial Public Class GartaNiaExplorer
 			' sleeping.
 			If MyBase.Visible Then
 				Try
-					UserCache.Clear()
-					UserCache.UserInformationCache.Clear()
+					Gartania.CacheHelperFunctions.UserCache.Clear()
+					Gartania.CacheHelperFunctions.UserCache.UserInformationCache.Clear()
 				Catch ex As Exception
 					MyBase.MsgBox(ex.Message)
 				Finally

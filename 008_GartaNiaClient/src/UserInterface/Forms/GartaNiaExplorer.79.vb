@@ -360,8 +360,8 @@ Partial Public Class GartaNiaExplorer
         actionBase.ParentType = node.ParentNodeType
         If TypeOf node Is Fundamentals.Model.Nodes.File Then
             actionBase.HasShortcut = (DirectCast(node, Fundamentals.Model.Nodes.File).HasShortcut)
-        ElseIf TypeOf node Is Document Then
-            actionBase.HasShortcut = (DirectCast(node, Document).HasShortcut)
+        ElseIf TypeOf node Is Fundamentals.Model.Document Then
+            actionBase.HasShortcut = (DirectCast(node, Fundamentals.Model.Document).HasShortcut)
         End If
         Return actionBase
     End Function

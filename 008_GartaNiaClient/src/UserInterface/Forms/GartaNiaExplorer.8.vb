@@ -72,9 +72,9 @@ Namespace UserInterface.Forms
                     ' Snoozed alerts are loaded along with active ones, so a snoozed watch-folder
                     ' alert is updated rather than a second one created. The no-files branch below
                     ' loads only active alerts.
-                    Dim DocumentAlerts As GartaNiaObjectList(Of Alert) = Alert.LoadActive(providerClone, False, False)
-                    DocumentAlerts.AddRange(Alert.LoadSnoozed(providerClone))
-                    Dim GartaniaDriveAlertAlert = CType(DocumentAlerts.Where(Function(x) x.EventType = AlertEventType.WatchFolderNotEmpty).FirstOrDefault, Alert)
+                    Dim DocumentAlerts As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Alert.Alert) = GartaNia.Fundamentals.Model.Alert.Alert.LoadActive(providerClone, False, False)
+                    DocumentAlerts.AddRange(GartaNia.Fundamentals.Model.Alert.Alert.LoadSnoozed(providerClone))
+                    Dim GartaniaDriveAlertAlert = CType(DocumentAlerts.Where(Function(x) x.EventType = AlertEventType.WatchFolderNotEmpty).FirstOrDefault, GartaNia.Fundamentals.Model.Alert.Alert)
                     If GartaniaDriveAlertAlert Is Nothing Then
                         'Create new GartaniaDriveAlert
                         GartaniaDriveAlertAlert = GartaniaDriveAlert.Create(providerClone)
@@ -130,8 +130,8 @@ Namespace UserInterface.Forms
                 Else
                     'No item in the watchfolder
                     'check if there is a gartania drive alert, if true, then execute it to set the "stop" Alert property to true
-                    Dim DocumentAlerts As GartaNiaObjectList(Of Alert) = Alert.LoadActive(providerClone, False, False)
-                    Dim GartaniaDriveAlertAlert = CType(DocumentAlerts.Where(Function(x) x.EventType = AlertEventType.WatchFolderNotEmpty).FirstOrDefault, Alert)
+                    Dim DocumentAlerts As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Alert.Alert) = GartaNia.Fundamentals.Model.Alert.Alert.LoadActive(providerClone, False, False)
+                    Dim GartaniaDriveAlertAlert = CType(DocumentAlerts.Where(Function(x) x.EventType = AlertEventType.WatchFolderNotEmpty).FirstOrDefault, GartaNia.Fundamentals.Model.Alert.Alert)
                     ' Executing the alert through the action model is what stops it. The alert is
                     ' not deleted here.
                     If Not GartaniaDriveAlertAlert Is Nothing Then

@@ -223,12 +223,12 @@ Namespace UserInterface.Forms
 
     Private Sub ReindexIndexesButtonItem_Click() Handles AdministrationPanel.ReindexIndexesButtonItemClick
       HidePreviewForm()
-      ReindexForm.ShowDialog()
+      Helper.ReindexForm.ShowDialog()
     End Sub
 
     Private Sub ActionCenterButtonItem_Click() Handles AdministrationPanel.ActionCenterButtonItemClick
       HidePreviewForm()
-      ActionCenterForm.ShowDialog()
+      Helper.ActionCenterForm.ShowDialog()
     End Sub
 
     ''' <summary>

@@ -32,7 +32,7 @@ Namespace UserInterface.Forms
 			' Runs for an explicit Republish action or for any input key. The element is resolved
 			' from the single selected OU item plus the document record.
 			If hotKeyEditedItemKey.Action = HotKey.HotKeyAction.Republish OrElse hotKeyEditedItemKey.IsInput Then
-				If hotKeyEditedItemKey.NodeType = NodeType.Document AndAlso
+				If hotKeyEditedItemKey.NodeType = Fundamentals.Enums.NodeType.Document AndAlso
 				   hotKeyEditedItemKey.RecordId > 0 Then
 					Dim oUItems = GetSelectedOUItems()
 					If oUItems.Count = 1 Then
@@ -69,7 +69,7 @@ Namespace UserInterface.Forms
 			' Same gating as ExternalRepublishDocument. Unlike republish, the view is refreshed
 			' afterwards.
 			If hotKeyEditedItemKey.Action = HotKey.HotKeyAction.Unpublish OrElse hotKeyEditedItemKey.IsInput Then
-				If hotKeyEditedItemKey.NodeType = NodeType.Document AndAlso
+				If hotKeyEditedItemKey.NodeType = Fundamentals.Enums.NodeType.Document AndAlso
 				   hotKeyEditedItemKey.RecordId > 0 Then
 					Dim oUItems = GetSelectedOUItems()
 					If oUItems.Count = 1 Then
@@ -276,10 +276,10 @@ Namespace UserInterface.Forms
 				End If
 				If selectednodeBase IsNot Nothing Then
 					Dim actionItem As ActionModel.ActionBase
-					If selectednodeBase.NodeType = NodeType.File OrElse selectednodeBase.NodeType = NodeType.WingateJobRun Then
+					If selectednodeBase.NodeType = Fundamentals.Enums.NodeType.File OrElse selectednodeBase.NodeType = Fundamentals.Enums.NodeType.WingateJobRun Then
 						actionItem = New ActionModel.FileAction
 						actionItem.Job = Enums.Job.SendGartaNiaFile_contact
-					ElseIf selectednodeBase.NodeType = NodeType.FileFolder Then
+					ElseIf selectednodeBase.NodeType = Fundamentals.Enums.NodeType.FileFolder Then
 						actionItem = New ActionModel.FileFolderAction
 						actionItem.Job = Enums.Job.SendGartaNiaFileFolder_contact
 					Else
@@ -329,13 +329,13 @@ Namespace UserInterface.Forms
 				End If
 				If selectedNodeBase IsNot Nothing Then
 					Dim actionItem As ActionModel.ActionBase
-					If selectedNodeBase.NodeType = NodeType.File OrElse selectedNodeBase.NodeType = NodeType.WingateJobRun Then
+					If selectedNodeBase.NodeType = Fundamentals.Enums.NodeType.File OrElse selectedNodeBase.NodeType = Fundamentals.Enums.NodeType.WingateJobRun Then
 						actionItem = New ActionModel.FileAction
 						actionItem.Job = Enums.Job.SendGartaNiaFile_template
-					ElseIf selectedNodeBase.NodeType = NodeType.FileFolder Then
+					ElseIf selectedNodeBase.NodeType = Fundamentals.Enums.NodeType.FileFolder Then
 						actionItem = New ActionModel.FileFolderAction
 						actionItem.Job = Enums.Job.SendGartaNiaFileFolder_template
-					ElseIf selectedNodeBase.NodeType = NodeType.Attachment OrElse selectedNodeBase.NodeType = NodeType.Document Then
+					ElseIf selectedNodeBase.NodeType = Fundamentals.Enums.NodeType.Attachment OrElse selectedNodeBase.NodeType = Fundamentals.Enums.NodeType.Document Then
 						' Documents and attachments share one job that sends them as an email
 						' attachment using a template.
 						actionItem = New ActionModel.DocumentAction(Nothing)
@@ -507,7 +507,7 @@ Namespace UserInterface.Forms
 			Dim Result As String
 
 			' A missing file yields "", which makes ShowOnScreen keep the default start position.
-			If File.Exists(CompleteFileName) = False Then
+			If Fundamentals.Model.File.Exists(CompleteFileName) = False Then
 				Result = ""
 			Else
 				Dim FileStream As FileStream

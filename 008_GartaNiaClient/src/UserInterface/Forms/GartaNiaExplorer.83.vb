@@ -36,7 +36,7 @@ Partial Public Class GartaNiaExplorer
         ' The clicked item's Tag must hold an ExplorerView, or CType throws. With an empty Tag
         ' nothing is saved, yet the sorting button is still hidden.
         Dim explorerView As ExplorerView = CType(CType(sender, ButtonItem).Tag, ExplorerView)
-        Dim selectedNode As NodeBase = CType(Me.OUTree.SelectedNode.Tag, NodeBase)
+        Dim selectedNode As Fundamentals.Model.Nodes.NodeBase = CType(Me.OUTree.SelectedNode.Tag, Fundamentals.Model.Nodes.NodeBase)
 
         Dim explorerViewRelation As ExplorerViewUserRelation = Nothing
         If selectedNode IsNot Nothing Then
@@ -172,7 +172,7 @@ Partial Public Class GartaNiaExplorer
     Public Sub EntraIDLogout()
         ' The stored credential is deleted only when the interaction setting is Yes_Manual. Other
         ' values leave it in place.
-        If CStsDropDown(Settings.AllSettings(Setting.SettingEnum.stInteractionWithMicrosoftEntraID).Value).Value = Setting.DropDownValueNew.Yes_Manual Then
+        If CStsDropDown(GartaNia.Fundamentals.Model.Settings.AllSettings(Setting.SettingEnum.stInteractionWithMicrosoftEntraID).Value).Value = Setting.DropDownValueNew.Yes_Manual Then
             CredentialManagerAPI.DeleteCredential(LoginForm.MSLoginOSAccStorageKey)
         End If
     End Sub
@@ -191,7 +191,7 @@ Partial Public Class GartaNiaExplorer
             My.MyApplication.SurveyFormCloseAtLogout()
 
             'logout
-            LogEntry.Log(MyApplication.Provider, 0, TableId.User, MyApplication.Provider.UserId, LogEntry.ActionType.CloseApplication)
+            Fundamentals.Model.Log.LogEntry.Log(MyApplication.Provider, 0, TableId.User, MyApplication.Provider.UserId, Fundamentals.Model.Log.LogEntry.ActionType.CloseApplication)
             UpdateApplicationUserPreferencesOnResize()
             PerformCloseActions()
             My.MyApplication.InstancesCount = 0
@@ -292,7 +292,7 @@ Partial Public Class GartaNiaExplorer
         Catch ex As Exception
             Try
                 Dim uniqueMsgCode As String = "13500851"
-                LogException.MultipleLog(MyApplication.Provider, uniqueMsgCode, ex.ToString, Log.ExceptionType.CodeProject, True, 3)
+                Fundamentals.Model.Log.LogException.MultipleLog(MyApplication.Provider, uniqueMsgCode, ex.ToString, Log.ExceptionType.CodeProject, True, 3)
             Catch innerex As Exception
 
             End Try
@@ -316,7 +316,7 @@ Partial Public Class GartaNiaExplorer
             Me.ChangeCurrrentUserImageLabelItem.Text = "<u>" & Label.GetLabel("@General_AddProfilePicture") & "</u>"
         End If
 
-        If CommonFunctions.GeneralPermission.HasPermission([Function].EditEmailsAndPhoneNumbers) Then
+        If CommonFunctions.GeneralPermission.HasPermission(Fundamentals.Enums.Function.EditEmailsAndPhoneNumbers) Then
             Me.EditEmailsLabelItem.Text = "<u>" & Label.GetLabel("@General_EditEmails") & "</u>"
         Else
             Me.EditEmailsLabelItem.Text = "<u>" & Label.GetLabel("@General_ShowEmails") & "</u>"
@@ -356,7 +356,7 @@ Partial Public Class GartaNiaExplorer
         End If
         ' This read-only rule matches the "Edit" or "Show" label text set in
         ' UpdateCurrentUserDataInBasicSettings.
-        editCurrentUserEmailsForm.ReadOnly = Not CommonFunctions.GeneralPermission.HasPermission([Function].EditEmailsAndPhoneNumbers)
+        editCurrentUserEmailsForm.ReadOnly = Not CommonFunctions.GeneralPermission.HasPermission(Fundamentals.Enums.Function.EditEmailsAndPhoneNumbers)
         editCurrentUserEmailsForm.ShowDialog(My.Application.GartaNiaExplorer)
     End Sub
 
@@ -478,7 +478,7 @@ Partial Public Class GartaNiaExplorer
 
                     errMsg += ex.ToString()
 
-                    LogException.LogFromClient(clonedProvider, errMsg, False)
+                    Fundamentals.Model.Log.LogException.LogFromClient(clonedProvider, errMsg, False)
 
                     Exit Sub
                 End Try
@@ -503,7 +503,7 @@ Partial Public Class GartaNiaExplorer
                     End If
                 End If
             Catch ex As Exception
-                LogException.LogFromClient(clonedProvider, ex, False)
+                Fundamentals.Model.Log.LogException.LogFromClient(clonedProvider, ex, False)
             Finally
                 If clonedProvider IsNot Nothing Then
                     clonedProvider.Dispose()

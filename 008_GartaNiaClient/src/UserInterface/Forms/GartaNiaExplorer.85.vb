@@ -25,8 +25,8 @@ Namespace UserInterface.Forms
         Inherits FormBase
 
         Implements IMessageFilter
-        Implements Interfaces.IHiddableForm
-        Implements Interfaces.IHotKeysDefinable
+        Implements IHiddableForm
+        Implements IHotKeysDefinable
 
 #Region "Compress PDF"
 
@@ -544,7 +544,7 @@ Namespace UserInterface.Forms
 
                 Case NodeType.FileFolder
                     locatorAction = New FileFolderAction
-                    Dim folder As FileFolder = Fundamentals.Model.FileFolder.LoadById(MyApplication.Provider, OUItem.Id, False)
+                    Dim folder As GartaNia.Fundamentals.Model.FileFolder = Fundamentals.Model.FileFolder.LoadById(MyApplication.Provider, OUItem.Id, False)
 
                     locatorAction.Job = Job.FileFolder_LinkToFolder_CopyPortalLocatorLink
                     locatorAction.Id = OUItem.Id

@@ -201,7 +201,7 @@ Partial Public Class GartaNiaExplorer
             Return
         End If
 
-        Dim checkPermission As New Document.CheckPermission(doc)
+        Dim checkPermission As New Fundamentals.Model.Document.CheckPermission(doc)
 
         ' The lock, native-document, permission and CheckOutToId = 0 conditions must all hold, and
         ' exactly one item must be selected. The final And evaluates GetSelectedOUItems even when

@@ -24,7 +24,7 @@ Partial Public Class GartaNiaExplorer
 
         If currentShipment IsNot Nothing Then
             Dim actionObject As ActionModel.ActionBase = New ActionModel.DigitalPostAction()
-            actionObject.Job = Common.Jobs.RetryFailedShipment
+            actionObject.Job = Fundamentals.Enums.Job.RetryFailedShipment
             actionObject.OpenerType = OpenerType.ContextMenu
             actionObject.Id = currentShipment.Id
             ' Only the retry action gets Owner and Explorer; the receipt action sets neither.
@@ -44,7 +44,7 @@ Partial Public Class GartaNiaExplorer
         ' messages do nothing.
         If messages.Count = 1 Then
             Dim actionObject As ActionModel.ActionBase = New ActionModel.DigitalPostAction()
-            actionObject.Job = Common.Jobs.RetrieveReceipt
+            actionObject.Job = Fundamentals.Enums.Job.RetrieveReceipt
             actionObject.OpenerType = OpenerType.ContextMenu
             actionObject.Id = messages(0).Id
             Dim ActionModel = New ActionModel.Action(actionObject)
@@ -81,7 +81,7 @@ Partial Public Class GartaNiaExplorer
                 If errorReportIdToLoad > 0 Then
                     Dim actionObject As ActionModel.ActionBase
                     actionObject = New ActionModel.DocumentAction(Nothing)
-                    actionObject.Job = Common.Jobs.OpenCommonReport
+                    actionObject.Job = Fundamentals.Enums.Job.OpenCommonReport
                     actionObject.OpenerType = OpenerType.ContextMenu
                     ' Id holds the report id, not the shipment id, even though Type is Shipment.
                     actionObject.Id = errorReportIdToLoad
@@ -141,7 +141,7 @@ Partial Public Class GartaNiaExplorer
                 If errorReportIdToLoad > 0 Then
                     Dim actionObject As ActionModel.ActionBase
                     actionObject = New ActionModel.DocumentAction(Nothing)
-                    actionObject.Job = Common.Jobs.OpenCommonReport
+                    actionObject.Job = Fundamentals.Enums.Job.OpenCommonReport
                     actionObject.OpenerType = OpenerType.ContextMenu
                     actionObject.Id = errorReportIdToLoad
                     actionObject.Type = NodeType.Shipment
@@ -192,7 +192,7 @@ Partial Public Class GartaNiaExplorer
                 If reportPrintedIdToLoad > 0 Then
                     Dim actionObject As ActionModel.ActionBase
                     actionObject = New ActionModel.DocumentAction(Nothing)
-                    actionObject.Job = Common.Jobs.OpenCommonReport
+                    actionObject.Job = Fundamentals.Enums.Job.OpenCommonReport
                     actionObject.OpenerType = OpenerType.ContextMenu
                     actionObject.Id = reportPrintedIdToLoad
                     actionObject.Type = NodeType.Shipment
@@ -348,7 +348,7 @@ Partial Public Class GartaNiaExplorer
 
                     Me.DocumentRegistrationButtonItem.Shortcuts.Clear()
 
-                    For Each DocumentType As DocumentType In selectedFileObject.FileType.RelatedDocumentRegistrationTypes
+                    For Each DocumentType As Fundamentals.Model.DocumentType In selectedFileObject.FileType.RelatedDocumentRegistrationTypes
 
                         Dim newButtonItem As New DevComponents.DotNetBar.ButtonItem
                         newButtonItem.Image = My.Resources.Resources.Document_32x32
@@ -383,7 +383,7 @@ Partial Public Class GartaNiaExplorer
         If Not selectedTemplateDocument Is Nothing Then
             ' The node comes from the tree selection at click time, not from the selection the
             ' menu was built for.
-            CreateNewOrganizationItem(CType(Me.OUTree.SelectedNode.Tag, Nodes.NodeBase), Common.Jobs.CreateNewTemplateDocument, CurrentExplorer, selectedTemplateDocument.Id, OpenerType.Ribbon)
+            CreateNewOrganizationItem(CType(Me.OUTree.SelectedNode.Tag, Nodes.NodeBase), Fundamentals.Enums.Job.CreateNewTemplateDocument, CurrentExplorer, selectedTemplateDocument.Id, OpenerType.Ribbon)
         End If
 
 
@@ -394,7 +394,7 @@ Partial Public Class GartaNiaExplorer
         If Not selectedDocumentType Is Nothing Then
             ' The node comes from the tree selection at click time, not from the selection the
             ' menu was built for.
-            CreateNewOrganizationItem(CType(Me.OUTree.SelectedNode.Tag, Nodes.NodeBase), Common.Jobs.RegisterDocumentToFileFromGallery, CurrentExplorer, selectedDocumentType.DocumentTypeId, OpenerType.Ribbon)
+            CreateNewOrganizationItem(CType(Me.OUTree.SelectedNode.Tag, Nodes.NodeBase), Fundamentals.Enums.Job.RegisterDocumentToFileFromGallery, CurrentExplorer, selectedDocumentType.DocumentTypeId, OpenerType.Ribbon)
         End If
 
 

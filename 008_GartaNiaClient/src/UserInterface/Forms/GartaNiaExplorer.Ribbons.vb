@@ -28,7 +28,7 @@ Partial Public Class GartaNiaExplorer
 
 #Region " Ribbon "
 
-    Private Sub CheckCreateRibbonForSelectedOu(ByVal nodeOu As OU)
+    Private Sub CheckCreateRibbonForSelectedOu(ByVal nodeOu As GartaNia.Fundamentals.Model.Nodes.OU)
         ' A root OU (Parent = 0) may only hold child OUs. Folder, file and shortcut buttons are
         ' hidden and disabled there.
         Dim isOuRoot As Boolean = nodeOu.Parent = 0
@@ -41,7 +41,7 @@ Partial Public Class GartaNiaExplorer
 
         Dim ouCreateOuFolder As GartaNiaRibbonButton = FolderOUCreateButton
         ouCreateOuFolder.Visible = Not isOuRoot
-        ouCreateOuFolder.Enabled = Not isOuRoot AndAlso OuPermission(ouId).HasPermission([Function].OU_Folder_Create)
+        ouCreateOuFolder.Enabled = Not isOuRoot AndAlso OuPermission(ouId).HasPermission([Function].OUFolder_Create)
 
         Dim fileCreateFile As GartaNiaRibbonButton = FileCreateButtonItem
         fileCreateFile.Visible = Not isOuRoot
@@ -58,14 +58,14 @@ Partial Public Class GartaNiaExplorer
         End If
     End Sub
 
-    Private Sub CheckCreateRibbonForSelectedOuFolder(ByVal nodeOuFolder As OUFolder)
+    Private Sub CheckCreateRibbonForSelectedOuFolder(ByVal nodeOuFolder As GartaNia.Fundamentals.Model.Nodes.OUFolder)
         Dim ouFolderId As Integer = nodeOuFolder.Id
 
         Dim ouFolderCreateOuFolder As GartaNiaRibbonButton = FolderOUCreateButton
         ' Inside an OU folder, all three creation buttons are always visible, and each is enabled
         ' only by its own permission.
         ouFolderCreateOuFolder.Visible = True
-        ouFolderCreateOuFolder.Enabled = OuFolderPermission(ouFolderId).HasPermission([Function].OU_Folder_Create)
+        ouFolderCreateOuFolder.Enabled = OuFolderPermission(ouFolderId).HasPermission([Function].OUFolder_Create)
 
         Dim ouFolderCreateFile As GartaNiaRibbonButton = FileCreateButtonItem
         ouFolderCreateFile.Visible = True
@@ -263,7 +263,7 @@ Partial Public Class GartaNiaExplorer
         Next
     End Sub
 
-    Private Sub CheckCreateRibbonForSelectedFile(ByVal nodeFile As File)
+    Private Sub CheckCreateRibbonForSelectedFile(ByVal nodeFile As GartaNia.Fundamentals.Model.File)
         ' Files whose automatic discarding is still under definition leave the ribbon exactly as
         ' it was.
         If nodeFile.AutomaticDiscardingState = DiscardingState.UnderDefinition Then

@@ -18,7 +18,7 @@ Partial Public Class GartaNiaExplorer
 
 #Region " DAILY MAIL ONLY "
 
-    Public Function LocateDocumentAsDailyMail(ByVal progress As RunningProcess, ByVal document As Document) As Boolean
+    Public Function LocateDocumentAsDailyMail(ByVal progress As RunningProcess, ByVal document As GartaNia.Fundamentals.Model.Document) As Boolean
         ' Returns False without a message unless the document is a non-journalized daily mail
         ' document.
         If document Is Nothing OrElse document.IsNotJournalizedDailyMailDocument = False Then Return False
@@ -44,7 +44,7 @@ Partial Public Class GartaNiaExplorer
 
 #End Region
 
-    Public Sub QuickSearchShowMsgDocumentDeleted(ByVal document As Document, ByVal progress As RunningProcess)
+    Public Sub QuickSearchShowMsgDocumentDeleted(ByVal document As GartaNia.Fundamentals.Model.Document, ByVal progress As RunningProcess)
         Dim UserDisplayName As String
         Dim DeleteDate As String
 
@@ -65,7 +65,7 @@ Partial Public Class GartaNiaExplorer
             DeleteDate = document.DeletedDate_LocalTime.ToLongDateString & Space(1) & document.DeletedDate_LocalTime.ToString("HH:mm")
             Dim caseTypeText As String = String.Empty
 
-            If document.Type = DocumentType.TemplateDocument Then
+            If document.Type = Fundamentals.Enums.DocumentType.TemplateDocument Then
                 caseTypeText = Label.GetLabel("@general_template")
             Else
                 ' Only the document label is lower-cased; the template label is used as returned.
@@ -110,7 +110,7 @@ Partial Public Class GartaNiaExplorer
         End If
     End Sub
 
-    Private Function LocateDocumentSearchResultItem(ByVal document As Document) As GartaNiaObjectList(Of NodeBase)
+    Private Function LocateDocumentSearchResultItem(ByVal document As GartaNia.Fundamentals.Model.Document) As GartaNiaObjectList(Of NodeBase)
         Dim documentNodePath As GartaNiaObjectList(Of NodeBase) = GartaNia.Fundamentals.Model.Nodes.NodeBase.GetTreePath(My.MyApplication.Provider, document.Id, NodeType.Document, NodeType.Document)
 
         If OUTree IsNot Nothing Then
@@ -119,12 +119,12 @@ Partial Public Class GartaNiaExplorer
             OUTree.DeselectNode(OUTree.SelectedNode, DevComponents.AdvTree.eTreeAction.Code)
             OUTree.LocateNode(documentNodePath, NodeType.File, document.ParentId)
 
-            Dim parentFolderType As FileFolder.FolderTypes
+            Dim parentFolderType As GartaNia.Fundamentals.Model.FileFolder.FolderTypes
 
             If document.ParentType = NodeType.Folder Then
-                Dim parentFolder As FileFolder
+                Dim parentFolder As GartaNia.Fundamentals.Model.FileFolder
 
-                parentFolder = FileFolder.LoadById(My.MyApplication.Provider, document.ParentId, False)
+                parentFolder = Fundamentals.Model.FileFolder.LoadById(My.MyApplication.Provider, document.ParentId, False)
 
                 If parentFolder IsNot Nothing Then
                     parentFolderType = parentFolder.FolderType
@@ -133,7 +133,7 @@ Partial Public Class GartaNiaExplorer
 
             ' parentFolderType keeps its default when the parent is not a folder or fails to load,
             ' so such documents take the grid branch.
-            If parentFolderType = FileFolder.FolderTypes.Media Then
+            If parentFolderType = Fundamentals.Model.FileFolder.FolderTypes.Media Then
                 LocateMediaItem(document.Id, NodeType.Document, False)
             Else
                 If OUTreeExplorer IsNot Nothing Then
@@ -239,12 +239,12 @@ Partial Public Class GartaNiaExplorer
     End Sub
 
     Public Function GetSearchResultBehaviourForOneItem() As Setting.SettingDropDownItemNew
-        Return CType(Settings.AllSettings(Setting.SettingEnum.SearchResultOnlyOneResultAction).Value, Setting.DropDownValueNew).Value(Setting.TypeSetting.ItemValue)
+        Return CType(GartaNia.Fundamentals.Model.Settings.AllSettings(Setting.SettingEnum.SearchResultOnlyOneResultAction).Value, Setting.DropDownValueNew).Value(Setting.TypeSetting.ItemValue)
     End Function
 
     Public Sub LocateOrShowPropertyFileSearchResultItem(ByVal fileId As Integer, ByVal progress As RunningProcess)
         ' Setting values other than these two do nothing.
-        Select Case CType(Settings.AllSettings(Setting.SettingEnum.SearchResultOnlyOneResultAction).Value, Setting.DropDownValueNew).Value(Setting.TypeSetting.ItemValue)
+        Select Case CType(GartaNia.Fundamentals.Model.Settings.AllSettings(Setting.SettingEnum.SearchResultOnlyOneResultAction).Value, Setting.DropDownValueNew).Value(Setting.TypeSetting.ItemValue)
             Case Setting.SettingDropDownItemNew.ShowExplorerToFile
                 LocateFileSearchResultItem(fileId, progress)
             Case Setting.SettingDropDownItemNew.ShowPropertyFile

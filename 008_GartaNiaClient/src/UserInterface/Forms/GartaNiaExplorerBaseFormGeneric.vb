@@ -215,13 +215,13 @@ Namespace UserInterface.Forms
 
             ' Button texts changed above can change their widths. Both the ribbon and the bar are
             ' laid out again so the new labels fit.
-            Me.RibbonControl.RecalcLayout()
+            Me.MainRibbon.RecalcLayout()
 
 
             Me.RecycleBinRibbonBar.RecalcLayout()
             Me.RecycleBinRibbonBar.Refresh()
 
-            Me.RibbonControl.Refresh()
+            Me.MainRibbon.Refresh()
 
         End Sub
 

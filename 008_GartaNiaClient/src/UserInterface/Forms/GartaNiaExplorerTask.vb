@@ -355,7 +355,7 @@ Partial Public Class GartaNiaExplorer
             TaskDeleteButtonItem.Image = My.Resources.Resources.DocumentFlowStop_16x16
             ' Abort is possible only for an in-progress flow. The current user must have started
             ' it or hold the DefaultDocumentFlowEmployee permission.
-            TaskDeleteButtonItem.Enabled = DocumentFlow.Status = DocumentFlowStatus.InProgress AndAlso (DocumentFlow.StartedByUserId = Common.MyApplication.Provider.UserId OrElse CommonFunctions.GeneralPermission.HasPermission([Function].DefaultDocumentFlowEmployee))
+            TaskDeleteButtonItem.Enabled = DocumentFlow.Status = DocumentFlowStatus.InProgress AndAlso (DocumentFlow.StartedByUserId = Common.MyApplication.Provider.UserId OrElse CommonFunctions.GeneralPermission.HasPermission(Fundamentals.Enums.Function.DefaultDocumentFlowEmployee))
             ' Passing Nothing makes these helpers exit at once. The related-document, related-file
             ' and e-mail buttons therefore stay disabled from the disable step.
             GartaNiaExplorerNotification_CheckRibbonForReferencedDocument(Nothing)
@@ -416,7 +416,7 @@ Partial Public Class GartaNiaExplorer
         TaskLocateDocumentButtonItem.Enabled = canAccess
         TaskShowRelatedDocumentPropertiesButtonItem.Enabled = canDisplayProperties
         ' Externally mirrored documents can be located and inspected, but never shown.
-        TaskShowRelatedDocumentButtonItem.Enabled = canDisplay AndAlso Not item.ReferenceDocumentType = DocumentType.ExternalDocumentMirroring
+        TaskShowRelatedDocumentButtonItem.Enabled = canDisplay AndAlso Not item.ReferenceDocumentType = Fundamentals.Enums.DocumentType.ExternalDocumentMirroring
     End Sub
 
     ''' <summary>
@@ -437,7 +437,7 @@ Partial Public Class GartaNiaExplorer
         canDisplay = canDisplay AndAlso item.ReferenceAutomaticDiscardingState = DiscardingState.Available
         TaskLocateDocumentButtonItem.Enabled = canAccess
         TaskShowRelatedDocumentPropertiesButtonItem.Enabled = canDisplayProperties
-        TaskShowRelatedDocumentButtonItem.Enabled = canDisplay AndAlso Not item.ReferenceDocumentType = DocumentType.ExternalDocumentMirroring
+        TaskShowRelatedDocumentButtonItem.Enabled = canDisplay AndAlso Not item.ReferenceDocumentType = Fundamentals.Enums.DocumentType.ExternalDocumentMirroring
     End Sub
 
     Private Sub GartaNiaExplorerTask_CheckRibbonForReferencedFile(ByVal item As GartaNia.Fundamentals.Model.Notification.Notification)

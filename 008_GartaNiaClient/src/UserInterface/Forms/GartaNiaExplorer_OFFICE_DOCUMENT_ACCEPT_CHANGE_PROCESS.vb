@@ -28,7 +28,7 @@ Partial Public Class GartaNiaExplorer
     ''' the daily mail view. It returns False without changing the view when the tree is missing or
     ''' the node cannot be selected.
     ''' </summary>
-    Private Function LocateDocumentInDailyMailExplorer(ByVal document As Document) As Boolean
+    Private Function LocateDocumentInDailyMailExplorer(ByVal document As GartaNia.Fundamentals.Model.Document) As Boolean
         If Me.OUTree Is Nothing Then Return False
 
         Dim dailyMailNodeSelected As Boolean
@@ -58,7 +58,7 @@ Partial Public Class GartaNiaExplorer
     ''' ActionType is compared as exact strings. Any value other than "properties" or "view" does
     ''' nothing and still returns True.
     ''' </summary>
-    Private Function PerformDnoActionsAfterLocate(ByVal document As Document, ByVal shortcutFileName As String) As Boolean
+    Private Function PerformDnoActionsAfterLocate(ByVal document As GartaNia.Fundamentals.Model.Document, ByVal shortcutFileName As String) As Boolean
         If Me.ActionType = "properties" Then
             CommonDocumentAction.Document_Edit(document, CommonFunctions.TemplateExplorer,
                 My.Application.OfficeDocumentSleep, False, False, Nothing, True, False)
@@ -81,7 +81,7 @@ Partial Public Class GartaNiaExplorer
                     Me.MsgBox(Label.GetLabel("@General_DocumentWIthNoActiveVersionAvailable"))
                 End If
             Else ' viewing some version
-                Dim versionDb As DocumentVersion = DocumentVersion.LoadById(Common.MyApplication.Provider, CInt(Me.DocumentVersionId))
+                Dim versionDb As Fundamentals.Model.DocumentVersion = Fundamentals.Model.DocumentVersion.LoadById(Common.MyApplication.Provider, CInt(Me.DocumentVersionId))
 
                 If versionDb Is Nothing Then
                     ShowErrorMessage(Label.GetLabel("@General_DocumentVersionXDeleted", shortcutFileName),
@@ -107,7 +107,7 @@ Partial Public Class GartaNiaExplorer
     ''' the first matching flag produces a message. For example, NotVisibleInOu combined with
     ''' DiscardedDocument shows only the permission message.
     ''' </summary>
-    Private Sub ShowMessageForNotAllowedDocument(ByVal document As Document, ByVal reasonForbiddenShow As DocumentAction.ReasonForbiddenShow)
+    Private Sub ShowMessageForNotAllowedDocument(ByVal document As GartaNia.Fundamentals.Model.Document, ByVal reasonForbiddenShow As DocumentAction.ReasonForbiddenShow)
         Dim errorMessage As String = String.Empty
         Dim errorTitle As String = String.Empty
 
@@ -146,12 +146,12 @@ Partial Public Class GartaNiaExplorer
         End If
     End Sub
 
-    Private Sub ShowMessageForNotFoundOrDeletedDocument(ByVal document As Document, ByVal shortcutFileName As String)
+    Private Sub ShowMessageForNotFoundOrDeletedDocument(ByVal document As GartaNia.Fundamentals.Model.Document, ByVal shortcutFileName As String)
         Dim errorMessage As String
         Dim errorTitle As String
 
         ' The document may be Nothing, and then the general "no longer exists" message is used.
-        If Not document Is Nothing AndAlso document.Type = DocumentType.Template Then
+        If Not document Is Nothing AndAlso document.Type = Fundamentals.Enums.DocumentType.Template Then
             errorMessage = Label.GetLabel("@Template_EitherMovedOrDeleted", shortcutFileName)
             errorTitle = Label.GetLabel("@Template_ConflictWithTemplates")
         Else

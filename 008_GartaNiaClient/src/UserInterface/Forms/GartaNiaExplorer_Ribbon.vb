@@ -57,7 +57,7 @@ Namespace UserInterface.Forms
             If selectedGroup IsNot Nothing Then
                 Dim hasDeletePermission As Boolean = False
                 If GeneralPermission IsNot Nothing Then
-                    hasDeletePermission = CType(GeneralPermission, PermissionHashTable).HasPermission([Function].ABDeleteGroupFromDB)
+                    hasDeletePermission = CType(GeneralPermission, PermissionHashTable).HasPermission(Fundamentals.Enums.Function.ABDeleteGroupFromDB)
                 End If
                 If hasDeletePermission Then
                     If selectedGroup.IsLocalGroup AndAlso Not selectedGroup.IsExternalGroup Then
@@ -70,7 +70,7 @@ Namespace UserInterface.Forms
             Try
                 Dim user As UserAndGroupItem
                 If users Is Nothing OrElse users.Count <> 1 Then Return False
-                If GeneralPermission Is Nothing OrElse Not CType(GeneralPermission, PermissionHashTable).HasPermission([Function].ManageableRightsChangePassword) Then Return False
+                If GeneralPermission Is Nothing OrElse Not CType(GeneralPermission, PermissionHashTable).HasPermission(Fundamentals.Enums.Function.ManageableRightsChangePassword) Then Return False
                 user = users(0)
                 If user Is Nothing Then Return False
                 ' A user with Id 1 can never be deleted, whatever its type.
@@ -122,7 +122,7 @@ Namespace UserInterface.Forms
         Private Sub ShowRibbonPanels(ByVal currentTreeType As TreeItemtype, ByVal currentTypeNode As ContactTypeTreeView.CurrentTypeNode)
             ' The permissions button appears only when the list filter setting is
             ' AddressbookAdvanced.
-            Dim AddressBookAdvanceEnabled As Boolean = CType(Settings.AllSettings(Setting.SettingEnum.Filterable_Lists).Value, Setting.DropDownValueNew).Value = Setting.Lists.AddressbookAdvanced
+            Dim AddressBookAdvanceEnabled As Boolean = CType(GartaNia.Fundamentals.Model.Settings.AllSettings(Setting.SettingEnum.Filterable_Lists).Value, Setting.DropDownValueNew).Value = Setting.Lists.AddressbookAdvanced
             ABAddressBookPermissionsButtonItem.Visible = AddressBookAdvanceEnabled
             OpenVCardButtonItem.Visible = currentTreeType = TreeItemtype.Contact AndAlso GartaNia.Fundamentals.Model.Email.Email.AdvancedOutlookFeaturesEnabled
             ' These early exits skip the visibility reset and ribbon recalculation when the panel
@@ -153,7 +153,7 @@ Namespace UserInterface.Forms
             ABSetPropertiesForMLContactsButtonItem.Visible = currentTreeType = TreeItemtype.LetterMailing
             ' Managing responsibles requires ManageableRightsChangePassword, the same right that
             ' user deletion checks.
-            ABUserManageResponsibleRibbonButton.Visible = currentTreeType = TreeItemtype.User AndAlso CType(GeneralPermission, PermissionHashTable).HasPermission([Function].ManageableRightsChangePassword)
+            ABUserManageResponsibleRibbonButton.Visible = currentTreeType = TreeItemtype.User AndAlso CType(GeneralPermission, PermissionHashTable).HasPermission(Fundamentals.Enums.Function.ManageableRightsChangePassword)
             ABCreateAttachCompanyButtonItem.Visible = currentTreeType = TreeItemtype.Contact
             ABCreateDetachButtonItem.Visible = currentTreeType = TreeItemtype.Contact
             AttachPersonButtonItem.Visible = currentTreeType = TreeItemtype.Contact
@@ -180,11 +180,11 @@ Namespace UserInterface.Forms
             ' created every contact or hold ABManageAllContacts. Otherwise the single
             ' ABDeleteContact right decides. AllowDelete is required in both cases.
             If GartaNia.Fundamentals.Model.AddressBook.Contact.ArePermissionsAllowed() Then
-                IsUserAllowedDeleteSelectedContacts = selectedContactItemList.AllowDelete AndAlso (selectedContactItemList.AreAllCreatedByCurrentUser OrElse HasABPermission([Function].ABManageAllContacts))
+                IsUserAllowedDeleteSelectedContacts = selectedContactItemList.AllowDelete AndAlso (selectedContactItemList.AreAllCreatedByCurrentUser OrElse HasABPermission(Fundamentals.Enums.Function.ABManageAllContacts))
             Else
                 Dim permissionTable As PermissionHashTable
                 permissionTable = CType(CommonFunctions.GeneralPermission, PermissionHashTable)
-                IsUserAllowedDeleteSelectedContacts = selectedContactItemList.AllowDelete AndAlso permissionTable.HasPermission([Function].ABDeleteContact)
+                IsUserAllowedDeleteSelectedContacts = selectedContactItemList.AllowDelete AndAlso permissionTable.HasPermission(Fundamentals.Enums.Function.ABDeleteContact)
             End If
 
             ' The dependency lookups run only after the permission check passes. A single contact
@@ -208,11 +208,11 @@ Namespace UserInterface.Forms
             End If
             If GartaNia.Fundamentals.Model.AddressBook.Contact.ArePermissionsAllowed Then
                 Dim provider = My.MyApplication.Provider
-                Return selectedContact.CreatedBy = provider.UserId OrElse HasABPermission([Function].ABManageAllContacts)
+                Return selectedContact.CreatedBy = provider.UserId OrElse HasABPermission(Fundamentals.Enums.Function.ABManageAllContacts)
             Else
                 Dim permissionTable As PermissionHashTable
                 permissionTable = CType(CommonFunctions.GeneralPermission, PermissionHashTable)
-                Return permissionTable.HasPermission([Function].ABMergeContact)
+                Return permissionTable.HasPermission(Fundamentals.Enums.Function.ABMergeContact)
             End If
 
         End Function
@@ -230,13 +230,13 @@ Namespace UserInterface.Forms
             Dim permission As Boolean = True
             ' Private lists need no rights. Shared lists need NewLetterMailingList for properties
             ' and DeleteLetterMailingList for deletion.
-            If letterMailingList.IsShared Then permission = CType(GeneralPermission, PermissionHashTable).HasPermission([Function].NewLetterMailingList)
+            If letterMailingList.IsShared Then permission = CType(GeneralPermission, PermissionHashTable).HasPermission(Fundamentals.Enums.Function.NewLetterMailingList)
             If permission Then
                 SetPropertiesButtonEnabled(ABPropertiesButtonItem, True)
                 ABSetPropertiesForMLContactsButtonItem.Enabled = True
             End If
             Dim iPermission As Boolean = True
-            If letterMailingList.IsShared Then iPermission = CType(GeneralPermission, PermissionHashTable).HasPermission([Function].DeleteLetterMailingList)
+            If letterMailingList.IsShared Then iPermission = CType(GeneralPermission, PermissionHashTable).HasPermission(Fundamentals.Enums.Function.DeleteLetterMailingList)
 
             Dim status = DependencyCache.InUse(My.MyApplication.Provider, LetterMailingListDependenceList, NodeType.LetterMailingList, letterMailingList.Id)
 
@@ -262,7 +262,7 @@ Namespace UserInterface.Forms
             If letterMailingList.IsShared Then
                 ' On a shared list, removing entries is gated by NewLetterMailingList, the same
                 ' right that governs the list's properties.
-                ABDeleteButtonItem.Enabled = CType(GeneralPermission, PermissionHashTable).HasPermission([Function].NewLetterMailingList)
+                ABDeleteButtonItem.Enabled = CType(GeneralPermission, PermissionHashTable).HasPermission(Fundamentals.Enums.Function.NewLetterMailingList)
             Else
                 ABDeleteButtonItem.Enabled = True
             End If

@@ -50,7 +50,7 @@ Partial Public Class GartaNiaExplorer
     Implements IMessageFilter, IHiddableForm, IHotKeysDefinable
 
     Private Sub SetupUserDefinedMenu(ByVal selectedContactItem As ContactItem)
-        Dim _menu As UserDefinedMenu = GetUserDefinedContextMenu(My.MyApplication.Provider, selectedContactItem.ContactTypeId, NodeType.ContactGroup, UserDefinedMenuStyle.ContextMenu, selectedContactItem.ContactTypeId)
+        Dim _menu As Fundamentals.Model.Menu.UserDefinedMenu = GetUserDefinedContextMenu(My.MyApplication.Provider, selectedContactItem.ContactTypeId, NodeType.ContactGroup, UserDefinedMenuStyle.ContextMenu, selectedContactItem.ContactTypeId)
         If Not _menu Is Nothing AndAlso _menu.ListItems.Count > 0 Then
             ' Walks backwards so that RemoveAt does not shift the items still to be checked; a
             ' forward loop would skip the item after each one removed.
@@ -134,7 +134,7 @@ Partial Public Class GartaNiaExplorer
         ' type passed here.
         UpdateABPermission(selectedContactTypeId)
 
-        Dim bABAllowedToEdit As Boolean = HasABPermission([Function].AB_Edit)
+        Dim bABAllowedToEdit As Boolean = HasABPermission(Fundamentals.Enums.Function.AB_Edit)
         Dim HasCvr As Boolean = common.MyApplication.License.HasModule(LicenseType.modCvr)
 
         ABCreateCompanyButtonItem.Enabled = bABAllowedToEdit
@@ -185,7 +185,7 @@ Partial Public Class GartaNiaExplorer
     Private Function GetABCustomExplorerViewButtonState() As Boolean
         ' True only when the default-settings value is 10017 and the user may see permissions.
         Return CType(Fundamentals.Model.Settings.AllSettings(SettingEnum.ApplyDefaultSettings).Value, DropDownValueNew).Value(TypeSetting.Standard) = 10017 _
-            AndAlso CommonFunctions.GeneralPermission.HasPermission([Function].SeePermissions)
+            AndAlso CommonFunctions.GeneralPermission.HasPermission(Fundamentals.Enums.Function.SeePermissions)
     End Function
 
     Private Sub CheckContactRibbon(ByVal selectedContactItemList As ContactItemList, ByVal isCurrentTypeContactType As Boolean, ByVal isCurrentTypeSearchResult As Boolean)
@@ -196,7 +196,7 @@ Partial Public Class GartaNiaExplorer
 
         UpdateABPermission(selectedContactTypeId)
 
-        Dim bABAllowedToEdit As Boolean = HasABPermission([Function].AB_Edit)
+        Dim bABAllowedToEdit As Boolean = HasABPermission(Fundamentals.Enums.Function.AB_Edit)
 
         ABCreateCompanyButtonItem.Enabled = If(isCurrentTypeContactType = False, False, bABAllowedToEdit)
         ABCreatePersonButtonItem.Enabled = If(isCurrentTypeContactType = False, False, bABAllowedToEdit)
@@ -217,7 +217,7 @@ Partial Public Class GartaNiaExplorer
         ABDeleteButtonItem.Enabled = IsUserAllowedDeleteSelectedContacts(selectedContactItemList)
         ABCheckEnableDisableContactButtonItem(selectedContactItemList)
         ABCreatePersonToCompanyButtonItem.Enabled = (isCurrentTypeContactType Or isCurrentTypeSearchResult) _
-            AndAlso HasABPermission([Function].AB_Edit) _
+            AndAlso HasABPermission(Fundamentals.Enums.Function.AB_Edit) _
             AndAlso selectedContactItemList.AllowCreatePersonToCompany AndAlso bSynchronizeOK <> False AndAlso selectedContactItem.IsShortcut = False
         OpenVCardButtonItem.Enabled = (isCurrentTypeContactType Or isCurrentTypeSearchResult)
         CompanyMergeButtonItem.Enabled = (bIsSynchronized = False OrElse bAllowEditSynchronized) AndAlso IsUserAllowedMergeSelectedContact(selectedContactItem)
@@ -230,7 +230,7 @@ Partial Public Class GartaNiaExplorer
         ' With contact permissions switched on, AB_EditPermission is also required. This can only
         ' turn the button off, never on.
         If ABPrimaryPersonButtonItem.Enabled AndAlso Fundamentals.Model.AddressBook.Contact.ArePermissionsAllowed Then
-            ABPrimaryPersonButtonItem.Enabled = ABPermission.HasPermission([Function].AB_EditPermission)
+            ABPrimaryPersonButtonItem.Enabled = ABPermission.HasPermission(Fundamentals.Enums.Function.AB_EditPermission)
         End If
 
         ' A disabled button is never shown checked, even for a primary person.
@@ -272,9 +272,9 @@ Partial Public Class GartaNiaExplorer
             Case SelectedContactsType.OnlyContactsEnabled, SelectedContactsType.OnlyContactsDisabled
                 Dim HasPermission As Boolean = True
                 If CurrentType = SelectedContactsType.OnlyContactsEnabled Then
-                    HasPermission = Me.HasABPermission([Function].AB_DisableContact)
+                    HasPermission = Me.HasABPermission(Fundamentals.Enums.Function.AB_DisableContact)
                 ElseIf CurrentType = SelectedContactsType.OnlyContactsDisabled Then
-                    HasPermission = Me.HasABPermission([Function].AB_EnableContact)
+                    HasPermission = Me.HasABPermission(Fundamentals.Enums.Function.AB_EnableContact)
                 End If
                 ABEnableDisableContactButtonItem.Enabled = HasPermission
 
@@ -306,7 +306,7 @@ Partial Public Class GartaNiaExplorer
 
         UpdateABPermission(selectedContactTypeId)
 
-        Dim bABAllowedToEdit As Boolean = HasABPermission([Function].AB_Edit)
+        Dim bABAllowedToEdit As Boolean = HasABPermission(Fundamentals.Enums.Function.AB_Edit)
         Dim HasCvr As Boolean = common.MyApplication.License.HasModule(LicenseType.modCvr)
 
         ABCreateCompanyButtonItem.Enabled = bABAllowedToEdit
@@ -332,14 +332,14 @@ Partial Public Class GartaNiaExplorer
                 If selectedContactItemList.AreAllCreatedByCurrentUser = False Then
                     For Each contactitem As ContactItem In selectedContactItemList
                         UpdateABPermission(contactitem.ContactTypeId)
-                        bAllowDelete = HasABPermission([Function].AB_RemoveContact)
+                        bAllowDelete = HasABPermission(Fundamentals.Enums.Function.AB_RemoveContact)
                         ' Stops at the first type that denies removal.
                         If bAllowDelete = False Then Exit For
                     Next
                 End If
             Else
                 ' Without contact permissions, only the general address-book permission counts.
-                bAllowDelete = CommonFunctions.GeneralPermission.HasPermission([Function].AddressBook_RemoveContact)
+                bAllowDelete = CommonFunctions.GeneralPermission.HasPermission(Fundamentals.Enums.Function.AddressBook_RemoveContact)
             End If
         End If
         ABDeleteButtonItem.Enabled = bAllowDelete
@@ -360,7 +360,7 @@ Partial Public Class GartaNiaExplorer
         Dim bAbGroupPermissionCreate As Boolean = False
         ' With no general permissions loaded, create stays disabled.
         If Not CommonFunctions.GeneralPermission Is Nothing Then
-            bAbGroupPermissionCreate = CommonFunctions.GeneralPermission.HasPermission([Function].AB_Group_Create)
+            bAbGroupPermissionCreate = CommonFunctions.GeneralPermission.HasPermission(Fundamentals.Enums.Function.AB_Group_Create)
         End If
         ABCreateGroupButtonItem.Enabled = bAbGroupPermissionCreate
         ' SelectedNode must not be Nothing here. TOTP account nodes never allow group creation.
@@ -406,11 +406,11 @@ Partial Public Class GartaNiaExplorer
         Dim bExternalGroupPermissionEdit As Boolean = selectedGroup.SynchronizeSource = Fundamentals.Enums.SynchronizeSource.EntraId AndAlso selectedGroup.Sid.ToLower = "local group"
 
         If Not CommonFunctions.GeneralPermission Is Nothing Then
-            bGroupPermissionCreate = CommonFunctions.GeneralPermission.HasPermission([Function].AB_Group_Create)
-            bGroupPermissionDelete = CommonFunctions.GeneralPermission.HasPermission([Function].AB_Group_Delete)
+            bGroupPermissionCreate = CommonFunctions.GeneralPermission.HasPermission(Fundamentals.Enums.Function.AB_Group_Create)
+            bGroupPermissionDelete = CommonFunctions.GeneralPermission.HasPermission(Fundamentals.Enums.Function.AB_Group_Delete)
             ' Web users can be created only in local groups that are not external. With no general
             ' permissions, the button keeps its previous state.
-            ABCreateWebUserButtonItem.Enabled = CommonFunctions.GeneralPermission.HasPermission([Function].AB_User_Create) AndAlso selectedGroup.IsLocalGroup AndAlso Not selectedGroup.IsExternalGroup
+            ABCreateWebUserButtonItem.Enabled = CommonFunctions.GeneralPermission.HasPermission(Fundamentals.Enums.Function.AB_User_Create) AndAlso selectedGroup.IsLocalGroup AndAlso Not selectedGroup.IsExternalGroup
         End If
 
         ' External groups also need the EntraId local-group condition above.

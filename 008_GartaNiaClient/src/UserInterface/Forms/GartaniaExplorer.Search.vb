@@ -3,7 +3,6 @@ Imports DevComponents.DotNetBar
 Imports GartaNia.Client.App
 Imports GartaNia.Client.Common
 Imports GartaNia.Client.Forms
-Imports GartaNia.Client.ClientInterfaces.IExplorerManager
 Imports GartaNia.Client.UserInterface.BaseClasses.ExplorerBase
 Imports GartaNia.Client.UserInterface.BaseClasses
 Imports GartaNia.Client.UserInterface.OU

@@ -154,7 +154,7 @@ Namespace UserInterface.Forms
         Private Shared Async Function ProcessMsgFile(filePath As String) As Task(Of EmailData)
             Try
                 Dim fileInfo = New IO.FileInfo(filePath)
-                Await Task.Delay(100)
+                Await Global.System.Threading.Tasks.Task.Delay(100)
 
                 Return New EmailData With {
                     .Subject = IO.Path.GetFileNameWithoutExtension(filePath),

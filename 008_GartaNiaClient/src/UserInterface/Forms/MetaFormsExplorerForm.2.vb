@@ -86,8 +86,8 @@ Namespace UserInterface.Forms
             ' VB And evaluates both sides, so the existence check runs even when the module is not
             ' licensed. The button shows only when the fields are absent and the module is
             ' licensed.
-            AddStateArchiveFieldsButtonItem.Visible = (Not IsStateArchiveFieldsExists()) And (My.Application.License.HasModule(License.LicenseType.Archive) = True)
-            AddMailRoomFieldsButtonItem.Visible = (Not IsMailRoomFieldsExists()) And (My.Application.License.HasModule(License.LicenseType.MailRoom) = True)
+            AddStateArchiveFieldsButtonItem.Visible = (Not IsStateArchiveFieldsExists()) And (My.Application.License.HasModule(Fundamentals.Model.License.LicenseType.Archive) = True)
+            AddMailRoomFieldsButtonItem.Visible = (Not IsMailRoomFieldsExists()) And (My.Application.License.HasModule(Fundamentals.Model.License.LicenseType.MailRoom) = True)
 
         End Sub
 

@@ -174,7 +174,7 @@ Partial Class MetaFormsExplorerForm
 
                         LevelListView.Items.Add(lvItem)
                     Next
-                    LevelListView.View = View.Details
+                    LevelListView.View = System.Windows.Forms.View.Details
                 End If
 
             Else
@@ -210,7 +210,7 @@ Partial Class MetaFormsExplorerForm
 
                     End If
                 End If
-                LevelListView.View = View.List
+                LevelListView.View = System.Windows.Forms.View.List
             End If
             HideControls(LevelListView)
             LevelListView.Show()
@@ -247,7 +247,7 @@ Partial Class MetaFormsExplorerForm
                         LevelListView.Items.Add(Item)
                     Next
                 End If
-                LevelListView.View = View.List
+                LevelListView.View = System.Windows.Forms.View.List
             End If
 
             LevelListView.Columns(0).Width = 180
@@ -412,7 +412,7 @@ Partial Class MetaFormsExplorerForm
 
     Private Sub MetaFieldExplorer_GridDoubleClick(ByVal MetaFieldItem As MetaFieldItem, ByVal node As Node) Handles MetaFieldExplorer.GridDoubleClick
         If Not MetaFieldItem Is Nothing Then
-            Call New GartaNia.Client.Menu.ContextMenu.Runtime(Job.FieldPropertiesDialog, MetaFieldItem.Id, NodeType.FieldSuperGridRow, TreeType.OnlyFieldTree, 0, Nothing, NodeType.None, Nothing, 0, Nothing, FolderTypes.None, "", False, OfflineState.Unknown, 0, 0, False, False).Execute()
+            Call New GartaNia.Client.Menu.ContextMenu.Runtime(Job.FieldPropertiesDialog, MetaFieldItem.Id, NodeType.FieldSuperGridRow, TreeType.OnlyFieldTree, 0, Nothing, NodeType.None, Nothing, 0, Nothing, FolderTypes.None, "", False, Fundamentals.Enums.OfflineState.Unknown, 0, 0, False, False).Execute()
             ' The grid is refreshed after the dialog only when a field group is selected.
             If TypeOf FieldDesignerTree.SelectedNode.Tag Is DesignerFieldGroupNode Then
                 RefreshMetaFieldGrid(FieldDesignerTree.SelectedNode)

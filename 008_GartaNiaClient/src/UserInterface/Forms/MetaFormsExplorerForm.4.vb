@@ -54,7 +54,7 @@ Partial Public Class MetaFormsExplorerForm
             If _action Is Nothing Then
                 Dim _nodeType As NodeType = NodeType.Form
                 Dim _treeType As TreeType = TreeType.FormDesigner
-                Dim _offline As OfflineState = OfflineState.Online
+                Dim _offline As OfflineState = Fundamentals.Enums.OfflineState.Online
 
                 Dim _contextRuntime As New Runtime(_job, MetaFormItem.Id, _nodeType, _treeType, 0, Nothing,
                                                    Nothing, Nothing, 0, Nothing, Nothing, "", False, _offline, 0, 0, False, False)
@@ -88,7 +88,7 @@ Partial Public Class MetaFormsExplorerForm
                 Dim designerTreeType As TreeType = TreeType.FormDesigner
                 Dim parentId As Integer = nodeItem.Parent
                 Dim _contextRuntime As New Runtime(_job, nodeItem.Id, selectedNodeType, designerTreeType, parentId, Nothing,
-                                                   Nothing, Nothing, 0, Nothing, Nothing, "", False, OfflineState.Online, 0, 0, False, False)
+                                                   Nothing, Nothing, 0, Nothing, Nothing, "", False, Fundamentals.Enums.OfflineState.Online, 0, 0, False, False)
 
                 _contextRuntime.Execute()
                 ResumeLayout()
@@ -554,7 +554,7 @@ Private Sub CreateMetaFieldButtonItemClick(ByVal sender As Object, ByVal e As Ev
     ' The field type's numeric value goes in the id argument. NewField runs before any refresh is
     ' attempted.
     Dim _contextRuntime As New Runtime(Job.NewField, CInt(bft), NodeType.Field, TreeType.MetaFields, 0, Nothing,
-                                       Nothing, Nothing, 0, Nothing, Nothing, "", False, OfflineState.Online, 0, 0, False, False)
+                                       Nothing, Nothing, 0, Nothing, Nothing, "", False, Fundamentals.Enums.OfflineState.Online, 0, 0, False, False)
     _contextRuntime.Execute()
 
     ' The refresh is best effort. Any exception, including a missing selected node or group node,

@@ -96,7 +96,7 @@ Namespace UserInterface.Forms
                 oContentMenu.Execute()
                 If TypeOf FieldDesignerTree.SelectedNode.Tag Is DesignerFieldGroupNode Then
                     RefreshMetaFieldGrid(FieldDesignerTree.SelectedNode)
-                    CheckRibbonFieldButtons()
+                    CheckRibbonFieldButtons(Nothing, Nothing)
                 End If
             Else
                 If (Not FieldDesignerTree.SelectedNode Is Nothing) Then
@@ -143,11 +143,11 @@ Namespace UserInterface.Forms
         ''' buttons on: when the tree loses focus and when a node is removed.
         ''' </summary>
         Private Sub FieldDesignerTree_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles FieldDesignerTree.LostFocus
-            CheckRibbonFieldButtons()
+            CheckRibbonFieldButtons(Nothing, Nothing)
         End Sub
 
         Private Sub FieldDesignerTree_RemoveNode(ByVal nodeData As Fundamentals.Model.Nodes.NodeBase) Handles FieldDesignerTree.RemoveNode
-            CheckRibbonFieldButtons()
+            CheckRibbonFieldButtons(Nothing, Nothing)
         End Sub
 
 
@@ -297,10 +297,10 @@ Namespace UserInterface.Forms
             ' then rechecks the other designer's buttons.
             If sender Is FieldDesignRibbonTabItem AndAlso FieldDesignRibbonTabItem.Checked Then
                 FieldDesignerButtonItem.RaiseClick()
-                CheckRibbonFormButtons()
+                CheckRibbonFormButtons(Nothing, Nothing)
             ElseIf sender Is FormDesignRibbonTabItem AndAlso FormDesignRibbonTabItem.Checked Then
                 FormDesignerButtonItem.RaiseClick()
-                CheckRibbonFieldButtons()
+                CheckRibbonFieldButtons(Nothing, Nothing)
             End If
 
         End Sub
@@ -509,7 +509,7 @@ Namespace UserInterface.Forms
         Private Sub MetaFormsExplorerForm_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Shown
             ' The buttons are checked and the ribbon is laid out and repainted before the rules ad
             ' is placed. The ad appears only when both the button and its bar are visible.
-            CheckRibbonFormButtons()
+            CheckRibbonFormButtons(Nothing, Nothing)
             MainRibbon.RecalcLayout()
             MainRibbon.Refresh()
             FormDesignRibbonPanel.Refresh()

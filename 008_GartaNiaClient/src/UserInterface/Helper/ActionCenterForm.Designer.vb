@@ -154,7 +154,7 @@ Partial Class ActionCenterForm
         Me.DateFromDateTimeInput.Anchor = CType((System.Windows.Forms.AnchorStyles.Left Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.DateFromDateTimeInput.AppointmentTitleTemplate = ""
         Me.DateFromDateTimeInput.ButtonAddAsAppointmentVisible = False
-        Me.DateFromDateTimeInput.ButtonPosition = GartaNia.Fundamentals.Enums.Designer.DateTimePicker.ButtonPosition.Right
+        Me.DateFromDateTimeInput.ButtonPosition = GartaNia.Fundamentals.Enums.Designer.DateTimePicker.ButtonPosition.InLine
         Me.DateFromDateTimeInput.CanGenerateEvents = True
         Me.DateFromDateTimeInput.Date = New Date(1900, 1, 2, 0, 0, 0, 0)
         Me.DateFromDateTimeInput.FieldName = ""

@@ -43,7 +43,7 @@ Public Class ActionCenterForm
 
     Private Sub ForceADSynchronizationButtonX_Click(sender As Object, e As EventArgs) Handles ForceADSynchronizationButtonX.Click
 
-        If (Client.Common.MyApplication.MsgBoxCustom(Client.GetLabel("@General_ConfirmForceADSynchronization"), "GartaNia", Client.GetLabel("@offline_sync"), String.Empty, Client.GetLabel("@General_Cancel"), Me) = DialogResult.Yes) Then
+        If (Client.Common.MyApplication.MsgBoxCustom(Client.GetLabel("@General_ConfirmForceADSynchronization"), "GartaNia", Client.GetLabel("@offline_sync"), String.Empty, Client.GetLabel("@General_Cancel"), Me.Handle) = DialogResult.Yes) Then
             ' Forcing saves the FORCE_AD_SYNCHRONIZATION marker as the last-run date. The label
             ' refresh right after reads it back, so the status changes at once instead of on the
             ' next tick.
@@ -67,7 +67,7 @@ Public Class ActionCenterForm
 
     Private Sub ReextractButtonX_Click(sender As Object, e As EventArgs) Handles ReextractButtonX.Click
 
-        If (Client.Common.MyApplication.MsgBoxCustom(Client.GetLabel("@General_ConfirmReExtract"), "GartaNia", Client.GetLabel("@general_reextract"), String.Empty, Client.GetLabel("@General_Cancel"), Me) = DialogResult.Yes) Then
+        If (Client.Common.MyApplication.MsgBoxCustom(Client.GetLabel("@General_ConfirmReExtract"), "GartaNia", Client.GetLabel("@general_reextract"), String.Empty, Client.GetLabel("@General_Cancel"), Me.Handle) = DialogResult.Yes) Then
 
             ' Inputs are checked only after confirmation, so an incomplete form still asks first.
             If (ExtensionComboBoxEx.SelectedItem Is Nothing) Then
@@ -230,7 +230,7 @@ Public Class ActionCenterForm
     End Sub
 
     Private Sub EntraIdButtonX_Click(sender As Object, e As EventArgs) Handles EntraIdButtonX.Click
-        If (Client.Common.MyApplication.MsgBoxCustom(Client.GetLabel("@EntraId_ConfirmSync"), "GartaNia", Client.GetLabel("@offline_sync"), String.Empty, Client.GetLabel("@General_Cancel"), Me) = DialogResult.Yes) Then
+        If (Client.Common.MyApplication.MsgBoxCustom(Client.GetLabel("@EntraId_ConfirmSync"), "GartaNia", Client.GetLabel("@offline_sync"), String.Empty, Client.GetLabel("@General_Cancel"), Me.Handle) = DialogResult.Yes) Then
             ' Same marker and format as the AD force handler, written to the Entra ID setting.
             Model.Setting.Value.CreateValueNew(My.MyApplication.Provider, Model.Setting.SettingEnum.LastEntraIdSyncDate, Model.Setting.Values.FORCE_AD_SYNCHRONIZATION.ToShortDateString, String.Empty).Save()
             SetTextToDateLastEntraIdSyncLabelX()

@@ -55,7 +55,7 @@ Public Class ReindexForm
     Private Sub ReindexDocumentsButtonX_Click(sender As Object, e As EventArgs) Handles ReindexDocumentsButtonX.Click
         ' Only an explicit Yes starts the rebuild; any other answer leaves the index untouched.
         If MsgBox(Label.GetLabel("@ReindexForm_ConfirmReindexDocuments"), MsgBoxStyle.Question Or MsgBoxStyle.YesNo, Nothing) = MsgBoxResult.Yes Then
-            dtSearch.DtSearchNoiseList.ReindexByTableId(My.MyApplication.Provider, TableId.Document)
+            Fundamentals.Model.dtSearch.DtSearchNoiseList.ReindexByTableId(My.MyApplication.Provider, TableId.Document)
         End If
 
     End Sub
@@ -67,7 +67,7 @@ Public Class ReindexForm
     ''' <param name="e"></param>
     Private Sub ReindexContactsButtonX_Click(sender As Object, e As EventArgs) Handles ReindexContactsButtonX.Click
         If MsgBox(Label.GetLabel("@ReindexForm_ConfirmReindexContacts"), MsgBoxStyle.Question Or MsgBoxStyle.YesNo, Nothing) = MsgBoxResult.Yes Then
-            dtSearch.DtSearchNoiseList.ReindexByTableId(My.MyApplication.Provider, TableId.Contact)
+            Fundamentals.Model.dtSearch.DtSearchNoiseList.ReindexByTableId(My.MyApplication.Provider, TableId.Contact)
         End If
     End Sub
 
@@ -78,7 +78,7 @@ Public Class ReindexForm
     ''' <param name="e"></param>
     Private Sub ReindexFilesButtonX_Click(sender As Object, e As EventArgs) Handles ReindexFilesButtonX.Click
         If MsgBox(Label.GetLabel("@ReindexForm_ConfrimReindexFiles"), MsgBoxStyle.Question Or MsgBoxStyle.YesNo, Nothing) = MsgBoxResult.Yes Then
-            dtSearch.DtSearchNoiseList.ReindexByTableId(My.MyApplication.Provider, TableId.File)
+            Fundamentals.Model.dtSearch.DtSearchNoiseList.ReindexByTableId(My.MyApplication.Provider, TableId.File)
         End If
     End Sub
 
@@ -90,7 +90,7 @@ Public Class ReindexForm
     Private Sub ReindexGroupsButtonX_Click(sender As Object, e As EventArgs) Handles ReindexGroupsButtonX.Click
         If MsgBox(Label.GetLabel("@ReindexForm_ConfirmReindexGroups"), MsgBoxStyle.Question Or MsgBoxStyle.YesNo, Nothing) = MsgBoxResult.Yes Then
             ' Groups map to TableId.UserGroup, not a separate group table.
-            dtSearch.DtSearchNoiseList.ReindexByTableId(My.MyApplication.Provider, TableId.UserGroup)
+            Fundamentals.Model.dtSearch.DtSearchNoiseList.ReindexByTableId(My.MyApplication.Provider, TableId.UserGroup)
         End If
     End Sub
 
@@ -101,7 +101,7 @@ Public Class ReindexForm
     ''' <param name="e"></param>
     Private Sub ReindexUsersButtonX_Click(sender As Object, e As EventArgs) Handles ReindexUsersButtonX.Click
         If MsgBox(Label.GetLabel("@ReindexForm_ConfirmReindexUsers"), MsgBoxStyle.Question Or MsgBoxStyle.YesNo, Nothing) = MsgBoxResult.Yes Then
-            dtSearch.DtSearchNoiseList.ReindexByTableId(My.MyApplication.Provider, TableId.User)
+            Fundamentals.Model.dtSearch.DtSearchNoiseList.ReindexByTableId(My.MyApplication.Provider, TableId.User)
         End If
     End Sub
 
@@ -113,7 +113,7 @@ Public Class ReindexForm
     Private Sub ReindexFileFoldersButtonX_Click(sender As Object, e As EventArgs) Handles ReindexFileFoldersButtonX.Click
         If MsgBox(Label.GetLabel("@ReindexForm_ConfirmReindexFileFolders"), MsgBoxStyle.Question Or MsgBoxStyle.YesNo, Nothing) = MsgBoxResult.Yes Then
             ' Document folders map to TableId.Folder.
-            dtSearch.DtSearchNoiseList.ReindexByTableId(My.MyApplication.Provider, TableId.Folder)
+            Fundamentals.Model.dtSearch.DtSearchNoiseList.ReindexByTableId(My.MyApplication.Provider, TableId.Folder)
         End If
     End Sub
 
@@ -143,7 +143,7 @@ Public Class ReindexForm
         If MsgBox(Label.GetLabel("@General_ConfirmArchiveAC"), MsgBoxStyle.Question Or MsgBoxStyle.YesNo, Nothing) = MsgBoxResult.Yes Then
             ' Archive cabinets are rebuilt through the OrganizationUnit table, matching the
             ' button's Ou name.
-            dtSearch.DtSearchNoiseList.ReindexByTableId(My.MyApplication.Provider, TableId.OrganizationUnit)
+            Fundamentals.Model.dtSearch.DtSearchNoiseList.ReindexByTableId(My.MyApplication.Provider, TableId.OrganizationUnit)
         End If
     End Sub
 

@@ -207,7 +207,7 @@ Namespace UserInterface.Localize
 
         Friend WithEvents MainTableLayoutPanel As TableLayoutPanel
         Friend WithEvents AliasTextBox As TextBox
-        Friend WithEvents AliasLabel As Label
+        Friend WithEvents AliasLabel As System.Windows.Forms.Label
         Friend WithEvents LanguageTextDGV As DevComponents.DotNetBar.Controls.DataGridViewX
         Friend WithEvents LabelItemBindingSource As System.Windows.Forms.BindingSource
         Friend WithEvents DGVTBCLanguageEnum As System.Windows.Forms.DataGridViewTextBoxColumn

@@ -63,7 +63,7 @@ Public Class LanguageSelectForm
 
     Private Sub OKButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OKButton.Click
         Try
-            Dim DefaultLanguage As Setting.Setting = Settings.AllSettings(Setting.SettingEnum.Language)
+            Dim DefaultLanguage As Setting.Setting = GartaNia.Fundamentals.Model.Settings.AllSettings(Setting.SettingEnum.Language)
             ' The system default is saved before the user's language is updated; if that update
             ' throws, the new default stays stored while the dialog returns Cancel.
             CType(DefaultLanguage.Value, Setting.GartaNiaObjectListValue(Of Language)).Value(Setting.TypeSetting.System) = LanguageId
@@ -71,7 +71,7 @@ Public Class LanguageSelectForm
             Users.User.UpdateUserLanguage(My.MyApplication.Provider, My.MyApplication.Provider.UserId, LanguageId)
             DialogResult = DialogResult.OK
         Catch ex As Exception
-            Dim dialog As New Forms.ExceptionMessage(ex)
+            Dim dialog As New Client.Forms.ExceptionMessage(ex)
             dialog.ShowDialog()
             DialogResult = DialogResult.Cancel
         End Try

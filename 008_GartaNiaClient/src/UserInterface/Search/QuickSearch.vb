@@ -33,6 +33,7 @@ Public Class QuickSearch
         Document
         File
         Contact
+        OU
     End Enum
 
     Public Property ReturnResultType As ResultType
@@ -113,7 +114,7 @@ Public Class QuickSearch
     ''' This setting decides whether Free text mode runs a free-text search or a title/name search.
     ''' </summary>
     Public Function GetQuickSearchNamingBehavior() As SettingDropDownItemNew
-        Return Settings.GetValue(Setting.SettingEnum.searchBehaviour)
+        Return Fundamentals.Model.Settings.GetValue(Fundamentals.Model.Setting.SettingEnum.searchBehaviour)
     End Function
 
     Private Sub SetLabels()
@@ -217,7 +218,7 @@ Public Class QuickSearch
                     End If
                     quickSearchCriteria.SearchCriteriaId = -1
                     quickSearchCriteria.SearchPreference.StartInNodeId = 0
-                    quickSearchCriteria.SearchPreference.StartInNodeType = NodeType.Organization
+                    quickSearchCriteria.SearchPreference.StartInNodeType = CommonEnums.NodeType.Organization
                     quickSearchCriteria.SearchPreference.SearchText = searchFor
                     quickSearchCriteria.SearchPreference.SearchTitle = ""
                     quickSearchCriteria.SearchPreference.SearchDescription = ""
@@ -226,8 +227,8 @@ Public Class QuickSearch
                     quickSearchCriteria.SearchPreference.SearchFileFolders = False
                     quickSearchCriteria.SearchPreference.SearchOuFolders = False
                     quickSearchCriteria.SearchPreference.Phonetic = False
-                    quickSearchCriteria.SearchCriteriaType = SearchCriteriaType.FileSearch
-                    quickSearchCriteria.SearchPreference.SearchCriteriaType = SearchCriteriaType.FileSearch
+                    quickSearchCriteria.SearchCriteriaType = CommonEnums.SearchCriteriaType.FileSearch
+                    quickSearchCriteria.SearchPreference.SearchCriteriaType = CommonEnums.SearchCriteriaType.FileSearch
                 End If
 
                 My.Application.GartaNiaExplorer.SearchFilterFlowControl.InitializeSearchControlWithSearchTemplate(quickSearchCriteria, Nothing)
@@ -384,7 +385,7 @@ Public Class QuickSearch
             If serverError IsNot Nothing AndAlso serverError.ServerException IsNot Nothing AndAlso serverError.ServerException.Message.ToLower.Contains("invalid search query") Then
                 MyApplication.MsgBox(serverError.ServerException.Message, MsgBoxStyle.MsgBoxHelp, Nothing, Nothing, "advancedsearch")
             Else
-                Dim exceptionForm = New Forms.ExceptionMessage(ex)
+                Dim exceptionForm = New Client.Forms.ExceptionMessage(ex)
                 exceptionForm.ShowDialog()
             End If
 
@@ -453,17 +454,17 @@ Public Class QuickSearch
                 .ExplorerViewId = explorerViewIdTemp
                 ' Relevance sorting is set only for a positive view id.
                 If explorerViewIdTemp > 0 Then
-                    .Sorting = SearchSorting.Relevance
+                    .Sorting = CommonEnums.SearchSorting.Relevance
                 End If
                 .DateFormat = My.Application.Culture.DateTimeFormat.ShortDatePattern
                 .TimeFormat = My.Application.Culture.DateTimeFormat.LongTimePattern
-                .SearchCriteriaType = SearchCriteriaType.FileSearch
+                .SearchCriteriaType = CommonEnums.SearchCriteriaType.FileSearch
             End With
 
             Dim searchQuery As Fundamentals.Model.Search
             searchQuery = Fundamentals.Model.Search.Create(MyApplication.Provider, searchPreference, 0, 0)
 
-            Dim oUDocument As HierarchyItem = New Document(My.MyApplication.Provider)
+            Dim oUDocument As HierarchyItem = New Fundamentals.Model.HierachyItems.Organization.Document(My.MyApplication.Provider)
             Dim hierarhyItems As New GartaNiaObjectList(Of HierarchyItem)
 
             ' A zero or negative view id on the query is replaced by the last selected one just
@@ -559,7 +560,7 @@ Public Class QuickSearch
                     If CType(ex, Fundamentals.Model.Providers.WebService.Provider.ExceptionOnServer).ServerException.Message.ToLower.Contains("invalid search query") Then
                         MyApplication.MsgBox(CType(ex, Fundamentals.Model.Providers.WebService.Provider.ExceptionOnServer).ServerException.Message, MsgBoxStyle.MsgBoxHelp, Nothing, Nothing, "advancedsearch")
                     Else
-                        Dim exceptionForm = New Forms.ExceptionMessage(ex)
+                        Dim exceptionForm = New Client.Forms.ExceptionMessage(ex)
                         exceptionForm.ShowDialog()
                     End If
                 End If
@@ -665,7 +666,7 @@ Public Class QuickSearch
                 End If
                 documentSearchCriteria.SearchCriteriaId = -1
                 documentSearchCriteria.SearchPreference.StartInNodeId = 0
-                documentSearchCriteria.SearchPreference.StartInNodeType = NodeType.Organization
+                documentSearchCriteria.SearchPreference.StartInNodeType = CommonEnums.NodeType.Organization
                 documentSearchCriteria.SearchPreference.SearchText = If(searchByName, "", searchFor)
                 documentSearchCriteria.SearchPreference.SearchTitle = If(searchByName, searchFor, "")
                 documentSearchCriteria.SearchPreference.SearchDescription = ""
@@ -677,12 +678,12 @@ Public Class QuickSearch
                 documentSearchCriteria.SearchPreference.Phonetic = False
                 documentSearchCriteria.SearchPreference.ExplorerViewId = explorerViewIdTemp
                 If explorerViewIdTemp > 0 Then
-                    documentSearchCriteria.SearchPreference.Sorting = SearchSorting.Relevance
+                    documentSearchCriteria.SearchPreference.Sorting = CommonEnums.SearchSorting.Relevance
                 End If
                 documentSearchCriteria.SearchPreference.DateFormat = My.Application.Culture.DateTimeFormat.ShortDatePattern
                 documentSearchCriteria.SearchPreference.TimeFormat = My.Application.Culture.DateTimeFormat.LongTimePattern
-                documentSearchCriteria.SearchCriteriaType = SearchCriteriaType.DocumentSearch
-                documentSearchCriteria.SearchPreference.SearchCriteriaType = SearchCriteriaType.DocumentSearch
+                documentSearchCriteria.SearchCriteriaType = CommonEnums.SearchCriteriaType.DocumentSearch
+                documentSearchCriteria.SearchPreference.SearchCriteriaType = CommonEnums.SearchCriteriaType.DocumentSearch
             End If
 
             If isSearchtabMode Then
@@ -711,17 +712,17 @@ Public Class QuickSearch
                 .SearchTitle = If(searchByName, searchFor, "")
                 .ExplorerViewId = explorerViewIdTemp
                 If explorerViewIdTemp > 0 Then
-                    .Sorting = SearchSorting.Relevance
+                    .Sorting = CommonEnums.SearchSorting.Relevance
                 End If
                 .DateFormat = My.Application.Culture.DateTimeFormat.ShortDatePattern
                 .TimeFormat = My.Application.Culture.DateTimeFormat.LongTimePattern
-                .SearchCriteriaType = SearchCriteriaType.FileSearch
+                .SearchCriteriaType = CommonEnums.SearchCriteriaType.FileSearch
             End With
 
             Dim searchQuery As Fundamentals.Model.Search
             searchQuery = Fundamentals.Model.Search.Create(MyApplication.Provider, searchPreference, 0, 0)
             Dim oUDocument As HierarchyItem
-            oUDocument = New Document(My.MyApplication.Provider)
+            oUDocument = New Fundamentals.Model.HierachyItems.Organization.Document(My.MyApplication.Provider)
 
             ContextMenuBuilder.StartProgress()
             ContextMenuBuilder.SetProgressText(Label.GetLabel("@Search_Searching"))
@@ -809,7 +810,7 @@ Public Class QuickSearch
             My.Application.GartaNiaExplorer.AB_LocateContact(contact)
 
         Catch ex As Exception
-            Dim exceptionForm As New Forms.ExceptionMessage(ex, Forms.ExceptionMessageDialogImage.Warning)
+            Dim exceptionForm As New Client.Forms.ExceptionMessage(ex, Client.Forms.ExceptionMessageDialogImage.Warning)
             exceptionForm.ShowDialog()
         End Try
 
@@ -1159,7 +1160,7 @@ Public Class QuickSearch
         Dim imgY = Math.Ceiling(btn.Height / 2 - 8)
 
         TextRenderer.DrawText(e.Graphics, btn.Text, Me.Font, New Point(textX, textY), btn.ForeColor, flags)
-        e.Graphics.DrawImage(btn.Image, imgX, imgY, imgWidth, imgHeight)
+        e.Graphics.DrawImage(btn.Image, CInt(imgX), CInt(imgY), imgWidth, imgHeight)
 
         ControlPaint.DrawBorder(e.Graphics, btn.ClientRectangle, borderColor, 1, ButtonBorderStyle.Solid, borderColor, 1, ButtonBorderStyle.Solid, borderColor, 1, ButtonBorderStyle.Solid, borderColor, 1, ButtonBorderStyle.Solid)
     End Sub

@@ -36,6 +36,8 @@ Namespace Model.AddressBook
             EnchancedPartPicker = 2
             ' Further members that callers use, numbered after the last value in order of first use.
             All = 3
+            ' Further members that callers use, numbered after the last value in order of first use.
+            Local_SQL = 4
         End Enum
 
         Public Enum SearchStrongTableIdFilter

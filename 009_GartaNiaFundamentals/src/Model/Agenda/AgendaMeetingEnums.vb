@@ -26,6 +26,13 @@ Public Enum AgendaMeetingStatus
     ForcedInMeeting = MeetingStarted
     Completed = MeetingEnded
     Closed = MinutesLocked
+    ' Further members that callers use, numbered after the last value in order of first use.
+    MINUTES_INCOMPLETE = 7
+    MINUTES_COMPLETE = 8
+    INPROGRESS = 9
+    [NEW] = 10
+    AGENDA = 11
+    APPENDIX = 12
 End Enum
 Public Enum AgendaMeetingAgendaType
 	NotDefined = -1

@@ -573,6 +573,8 @@ Namespace Model.Designer
             ParentFields = 1
             <LabelAttribute("@Partpicker_Partpicker")>
             ContactPicker = 2
+            ' Further members that callers use, numbered after the last value in order of first use.
+            None = 3
         End Enum
 
 #End Region

@@ -132,6 +132,11 @@ Public Class Diagnostics
         VideoConvertorService = 5
         SigningService = 6
         PropertyMonitorService = 7
+        ' Further members that callers use, numbered after the last value in order of first use.
+        Database = 8
+        Activation = 9
+        GartaNia = 10
+        DocumentStore = 11
     End Enum
 
 #End Region

@@ -530,6 +530,12 @@ Namespace Model.DigitalPost
             <Label("@si_completed")> Completed = 4
             <Label("@DigitalMail_CompletedWithErrors")> CompletedWithErrors = 8
             <Label("@sign_voided")> Aborted = 16
+            ' Further members that callers use, numbered after the last value in order of first use.
+            FinishedProcessingDocuments = 32
+            InProgress = 64
+            Canceled = 128
+            FinishedWithErrors = 256
+            ManuallyFinished = 512
         End Enum
 
         <Flags()>

@@ -17,6 +17,10 @@ Namespace Model.Explorers
             All = 0
             DocumentExplorer = 1
             AddressBook = 2
+            ' Further members that callers use, numbered after the last value in order of first use.
+            ContactColumnView = 3
+            Gui = 4
+            SearchResult = 5
         End Enum
 
         Public Const NodeTypesMaxLength As Integer = 250

@@ -375,6 +375,8 @@ Namespace Model.ExternalPublish
       Original = 0
       Pdf = 1
       Xml = 2
+        ' Further members that callers use, numbered after the last value in order of first use.
+        File = 3
     End Enum
 
     Public Property PublishAsPdf As PublishType

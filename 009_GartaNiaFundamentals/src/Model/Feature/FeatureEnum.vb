@@ -330,5 +330,33 @@ Public Enum FeatureEnum
 	''' </summary>
 	PublicAccessGetMaterials
 
+    ' Further members that callers use, numbered after the last value in order of first use.
+    ContextMenuEditor = 205
+    Signing = 206
+    AddressbookColumnView = 207
+    AddressbookManageResponsible = 208
+    RelatedDocuments = 209
+    ContextFilter = 210
+    PreviewPanel = 211
+    AdvancedShortcutSearch = 212
+    SearchShortcutsCreateQuickSearchButton = 213
+    Module_AddressBook = 214
+    PDFUAPartialAndFullValidation = 215
+    UserPreference_DocumentSummaryCard = 216
+    PeoplePermissions = 217
+    Rules = 218
+    ' Further members that callers use, numbered after the last value in order of first use.
+    QUICK_SEARCH = 219
+    SendToOutlook = 220
+    Carousel_Viewbuttons_Documents = 221
+    Preview_Panel_item = 222
+    Last_used_elements = 223
+    Signing_Ribbon_TabItem = 224
+    OneDrive_Ribbon_TabItem = 225
+    Settings_UserBalloon = 226
+    Sign_Out_UserBalloon = 227
+    Change_style = 228
+    Lock_View_Bar = 229
+    Show_Version = 230
 End Enum
 End Namespace

@@ -1084,6 +1084,181 @@ Namespace Model.HotKeys
             CreateMediaFolder = 80
             <HotKeyActionAttribute(ShortCut.CtrlShiftU, CType(779, Images), False, True, False)>
             CreateMedia = 81
+            ' Further members that callers use, numbered after the last value in order of first use.
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            EditGlobalSetting = 82
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            ClearFixed = 83
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            Help = 84
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            Add = 85
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            None = 86
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            ShowThePortalPage = 87
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            AddNewExplorerWindow = 88
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            ShowClipBoard = 89
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            Search = 90
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            RestoreDocument = 91
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            ContactSearch = 92
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            AddFolder = 93
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            ShowDocumentProperty = 94
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            DeleteObject = 95
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            ShowCurrentDocument = 96
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            AddToFavourites = 97
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            Send2Template = 98
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            Send2ClipBoardAsLink = 99
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            OpenFavouriteSharedContent = 100
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            ExternalPublishDocument = 101
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            ExternalRepublishDocument = 102
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            ExternalUnpublishDocument = 103
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            SaveLocal = 104
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            SendByEMail = 105
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            Coo_SearchInMailList_ApplyBuiltFilters = 106
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            CopyToClipBoard = 107
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            SaveToWebSpace = 108
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            ShowJobLog = 109
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            SendNumberToClipboardButton = 110
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            ShowSpecificVersion = 111
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            ShowDocumentRevisionVersions = 112
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            ShowDocumentCertifiedVersions = 113
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            OpenCloseViewBar = 114
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            ViewItemProperties = 115
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            LogView = 116
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            SendToPrinter = 117
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            CopyDocumentToClipBoard = 118
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            ComposeWordDocumentToPC = 119
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            ComposeWordDocumentToEmail = 120
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            ComposeWordDocumentToClipBoard = 121
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            ComposeWordDocumentToURL = 122
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            ComposeWordDocumentToFile = 123
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            ComposeWordDocumentToEmailAttachment = 124
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            ComposeWordDocumentToEMailFromTemplate = 125
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            ComposeWordDocumentToContactProperty = 126
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            ComposeWordDocumentToPDFToPC = 127
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            ComposeWordDocumentToPDFEmailAttachment = 128
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            ComposeWordDocumentToPDFClipboard = 129
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            ComposeWordDocumentToPDFContactProperty = 130
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            DocumentFromTemplate = 131
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            CreateDocumentAndFillWithMergeData = 132
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            DocumentShortcut = 133
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            LinkedDocument = 134
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            DocumentRegistration = 135
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            FileFolder = 136
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            File = 137
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            FileShortcut = 138
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            CreateNewForm = 139
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            SharePoint_CreateEmailFolders = 140
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            SharePoint_UploadEmail = 141
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            AgendaFolder = 142
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            DeleteAgendaItem = 143
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            CopyDocumentNumberToClipboard = 144
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            MediaCreateFolder = 145
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            MediaImport = 146
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            CheckOut = 147
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            OpenLog = 148
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            PrintItem = 149
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            UnlockDocument = 150
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            DeleteDocument = 151
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            FocusQuickSearch = 152
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            OpenInShowArea = 153
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            ShowLatestPublishedVersion = 154
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            ShowLatestDraftVersion = 155
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            RePublishWithHotKeys = 156
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            UnPublishWithHotkeys = 157
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            PublishWithHotKeys = 158
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            Republish = 159
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            Unpublish = 160
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            ShowDocumentTemplates = 161
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            ShowDocumentRegistrationTypes = 162
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            NotSet = 163
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            FieldProperties = 164
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            Edit = 165
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            NewSynonymNew = 166
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            SynonymDeleteSynonym = 167
+            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
+            GeneralHelp = 168
         End Enum
 
         ''' <summary>

@@ -65,6 +65,9 @@ Namespace Model.Integration
             <LabelAttribute("@General_Unknown")> Unknown = 0
             <LabelAttribute("@General_YEAR/MONTH/DAY")> YearMonthDate = 1
             <LabelAttribute("@General_NoStructureMax1000Cases")> NoStructure = 2
+            ' Further members that callers use, numbered after the last value in order of first use.
+            FullStructure = 3
+            ArchiveCabinetOnly = 4
         End Enum
 
         Public Enum ArchiveStructurePart
@@ -122,6 +125,21 @@ Namespace Model.Integration
 
             ''' <summary>NoCreateFilePermissions</summary>
             NoCreateFilePermissions = 4096
+            ' Further members that callers use, numbered after the last value in order of first use.
+            NotFoundConfiguration = 8192
+            NotFoundRootFolder = 16384
+            RootFolder = 32768
+            ArchiveStructure = 65536
+            ArchiveStructureFormat = 131072
+            UnknownFileType = 262144
+            WrongConfiguration = 524288
+            OUCannotBeLoaded = 1048576
+            NotFoundLastRootFolder = 2097152
+            LastRootFolderCannotBeLoaded = 4194304
+            NoPermissionForOUs = 8388608
+            NoPermissionForFileCreation = 16777216
+            ' Further members that callers use, numbered after the last value in order of first use.
+            Undefined = 33554432
         End Enum
 
 #End Region

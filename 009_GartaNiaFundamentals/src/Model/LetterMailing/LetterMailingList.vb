@@ -194,6 +194,12 @@ Namespace Model.LetterMailing
       HideContactsWithoutAddress = 4
       HideContactsWithoutPrimaryPerson = 8
       HideContactsWithoutEmail = 16
+        ' Further members that callers use, numbered after the last value in order of first use.
+        AllContacts = 17
+        Valid = 18
+        WithoutAddress = 19
+        WithoutPrimaryPerson = 20
+        WithoutEmail = 21
     End Enum
 
     ''' <summary>

@@ -53,6 +53,11 @@ Public Class License
     UnableToLoadSQLServerSystemInfo = 256
     WrongSQLServerEdition = 512
     WrongAPIKeyOrInstallationId = 1024
+      ' Further members that callers use, numbered after the last value in order of first use.
+      InvalidKey = 2048
+      Correct = 4096
+      Missing = 8192
+      SubType_NotPresenttype_NOTDEFINED = 16384
   End Enum
 
   Public Class HardcodedLicenseTypeInfo

@@ -486,6 +486,8 @@ Public Class Label : Inherits GartaNiaObject : Implements ICloneable
         ''' These Labels are always editable and can be Renamed and Deleted by the User and Administrator.
         ''' </summary>
         UserCreated
+        ' Further members that callers use, numbered after the last value in order of first use.
+        CustomLabel = 2
     End Enum
 
 #End Region

@@ -5,7 +5,7 @@ Namespace Model.Localization
   ''' Wraps one Languages value for a provider. Display text comes from the shared DisplayName
   ''' lookup, and the label system translates it.
   ''' </summary>
-  Public Class Language
+  Partial Public Class Language
     Inherits GartaNiaObject
 
 #Region "Private variables"
@@ -42,7 +42,7 @@ Namespace Model.Localization
       Get
         ' This calls the shared, indexed DisplayName below. It yields a label key such as
         ' "@Language_Danish", not readable text.
-        DisplayName = Language.DisplayName(_Language)
+        DisplayName = Model.Localization.Language.DisplayName(_Language)
       End Get
     End Property
 

@@ -48,5 +48,15 @@ Namespace Model.Log
         OWA = 41
         ' Further member that callers use (030 ShortLifeObjectCache, 008), numbered after the last value.
         Exception = 42
+        ' Further members that the Office add-in (014/015) logs with.
+        Information = 43
+        OtherHandledException = 44
+        ' Further members that callers use, numbered after the last value in order of first use.
+        core = 45
+        MsgBox_ExpandedException = 46
+        [Error] = 47
+        ExceptionWithoutMSG = 48
+        CodeProject = 49
+        All_Internal = 50
     End Enum
 End Namespace

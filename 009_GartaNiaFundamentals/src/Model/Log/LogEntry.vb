@@ -532,6 +532,9 @@ Namespace Model.Log
             UpdateExternalData
             DeleteExternalData
             CreateAgendaPDF
+            ' Further members that callers use, numbered after the last value in order of first use.
+            Update = 235
+            DigitalPostShipmentCompleted = 236
         End Enum
 
         Public Const EntryDataMaxLength As Integer = -1

@@ -168,7 +168,12 @@ Namespace Model.Log
         ''' <summary>
         ''' Should ONLY be called from the client and never from WebService, ScheduledTask or the Word Add-In.
         ''' </summary>
-        Public Shared Sub LogFromClient(provider As Provider, exceptionMessage As String, Optional isTryCatched As Boolean = False)
+        Public Shared Sub LogFromClient(provider As Provider, exceptionMessage As String, Optional isTryCatched As Boolean = False, Optional isNecessaryToSave As Boolean = True)
+            ' Without isNecessaryToSave the message is only traced, not saved on the server.
+            If Not isNecessaryToSave Then
+                Trace.WriteLine(exceptionMessage, "GartaNia client exception")
+                Return
+            End If
             Try
                 ' Clone() is cast back to Provider. A Nothing provider throws here, the Catch
                 ' swallows it, and nothing is logged.

@@ -24,6 +24,8 @@ Namespace Model.MetaForms
         Public Enum SortType As Integer
             ById = 0
             ByName = 1
+            ' Further members that callers use, numbered after the last value in order of first use.
+            Title = 2
         End Enum
 
 #Region "CREATION METHODS"

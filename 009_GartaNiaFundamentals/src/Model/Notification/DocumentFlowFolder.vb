@@ -147,6 +147,10 @@ Namespace Model.Notification
       Completed = 2
       ActiveStartedByMe = 3
       CompletedStartedByMe = 4
+        ' Further members that callers use, numbered after the last value in order of first use.
+        None = 5
+        Inbox = 6
+        Outbox = 7
     End Enum
 #End Region
 

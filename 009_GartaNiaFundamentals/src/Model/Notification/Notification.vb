@@ -38,6 +38,12 @@ Namespace Model.Notification
             AssignedToMe = 64
             AssignedByMe = 128
             Unassigned = 256
+            ' Further members that callers use, numbered after the last value in order of first use.
+            Unread = 257
+            Read = 258
+            Informed = 259
+            Moved = 260
+            Deleted = 261
         End Enum
 
         ''' <summary>
@@ -55,6 +61,8 @@ Namespace Model.Notification
             InvoiceApprovalNotification
             DocumentFlowNotification
             TaskAndDocumentFlowNotification
+            ' Further members that callers use, numbered after the last value in order of first use.
+            Recurring = 6
         End Enum
 
         ''' <summary>

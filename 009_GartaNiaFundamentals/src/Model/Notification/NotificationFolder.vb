@@ -26,6 +26,12 @@ Namespace Model.Notification
       AssignedToMe = 1
       AssignedToOthersByMe = 2
       TasksForObject = 3
+        ' Further members that callers use, numbered after the last value in order of first use.
+        None = 4
+        AssignedByYou = 5
+        Archive = 6
+        Inbox = 7
+        Outbox = 8
     End Enum
 
 

@@ -1840,6 +1840,7 @@ Namespace Model.Part
             ' Further members that callers use, numbered after the last value in order of first use.
             CopyAndAddMissing = 4
             CopyAndReplace = 5
+            ConsiderOnlyTheFirst = 6
         End Enum
 
 #End Region

@@ -31,6 +31,8 @@ Namespace Model.PerfomanceTest
       FirstLess = -1
       Equals = 0
       FirstMore = 1
+        ' Further members that callers use, numbered after the last value in order of first use.
+        FirstVersionBig = 2
     End Enum
 
     ''' <summary>

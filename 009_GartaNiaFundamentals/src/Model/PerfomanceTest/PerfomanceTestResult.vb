@@ -232,6 +232,36 @@ Namespace Model.PerfomanceTest
         AddressBookLoadListContacts = 18
             ' Further members that callers use, numbered after the last value in order of first use.
             Unknown = 19
+        ' Further members that callers use, numbered after the last value in order of first use.
+        SimpleTestEmpty = 20
+        UploadDocuments = 21
+        UploadDocumentsAsHTML = 22
+        CheckHDToDS = 23
+        SmallDocument = 24
+        BigDocument = 25
+        CopyNetworkSendFiles = 26
+        CopyNetworkGetFiles = 27
+        DocumentStorageSend = 28
+        DocumentStorageGet = 29
+        InsertXRowsIntoDB = 30
+        SelectQueryDB = 31
+        ReadingDataFromDB = 32
+        AddressBook = 33
+        OutlookAddin = 34
+        SmallWebServiceCall = 35
+        BigWebServiceCall = 36
+        PingWebServer = 37
+        CopyHDRO_HD = 38
+        CopyHD_DS = 39
+        CopyHDRO_DS = 40
+        DSHDUploadLotsDoc = 41
+        CopyHD_HDRO = 42
+        DSHDUploadHugeDoc = 43
+        Insert = 44
+        OutlookLoadTree = 45
+        WSGetEmptyDataFromWebService = 46
+        WSGetHeavyDataFromWebService = 47
+        NetworkByPing = 48
     End Enum
 
     Public Enum TypeTestResult
@@ -242,6 +272,14 @@ Namespace Model.PerfomanceTest
       Canceled = 4
       ' The state the database provider starts a run in before it knows the outcome.
       Unknown = 5
+        ' Further members that callers use, numbered after the last value in order of first use.
+        [Error] = 6
+        ErrorService = 7
+        None = 8
+        UnknowResult = 9
+        Successful = 10
+        OneIterationSuccessfull = 11
+        Cancel = 12
     End Enum
 
 #End Region

@@ -796,6 +796,10 @@ Namespace Model.Preferences
       File
       Document
       AddressBook
+        ' Further members that callers use, numbered after the last value in order of first use.
+        FileSearch = 3
+        DocumentSearch = 4
+        AddressbookSearch = 5
     End Enum
 
     ''' <summary>
@@ -805,6 +809,10 @@ Namespace Model.Preferences
       Number
       Identity
       FreeText
+        ' Further members that callers use, numbered after the last value in order of first use.
+        NumberSearch = 3
+        IdentitySearch = 4
+        FreeTextSearch = 5
     End Enum
 
     Public Property QuickSearchSelectedItem As QuickSearchItem
@@ -832,6 +840,10 @@ Namespace Model.Preferences
       NoPreview
       Horizontal
       Vertical
+        ' Further members that callers use, numbered after the last value in order of first use.
+        ExpandedActive = 3
+        HorizontalPreview = 4
+        VerticalPreview = 5
     End Enum
 
     Dim _CurrentPreviewStyle As PreviewStyle = PreviewStyle.NoPreview

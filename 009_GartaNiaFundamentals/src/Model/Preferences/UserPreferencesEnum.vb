@@ -23,5 +23,10 @@ Namespace Model.Preferences
         SigningEnvelopeSearchPreferences = 15
         DigitalPostSearchPreferences = 16
         LastItem = 99
+        ' Further members that callers use, numbered after the last value in order of first use.
+        SearchMailList = 100
+        All = 101
+        addressBook = 102
+        Task = 103
     End Enum
 End Namespace

@@ -347,5 +347,28 @@ Namespace Model.Setting
         ArchiveTypeNotSet = 10381
         AutoVersionYesUseVersionHistory = 10382
         ResizeImageAutomaticWithoutGartaNiaSetting = 10383
+        ' Further members that callers use, numbered after the last value in order of first use.
+        General_ExplorerGridContextMenu_TypeOfControl_CustomViewMetroUi = 10384
+        General_ExplorerGridContextMenu_TypeOfControl_CustomViewMetro = 10385
+        Cache_Clear_Always = 10386
+        Cache_Clear_Week = 10387
+        Cache_Clear_Month = 10388
+        SecurityPermission = 10389
+        TreeExplorerView = 10390
+        ShowCrossreferencesFromShortcuts_AccordingToUserPermissions = 10391
+        GartaNia_ucOUItems_CheckOutDocument = 10392
+        GartaNia_ucOUItems_EditDocument = 10393
+        GartaNia_ucOUItems_OpenDocumentReadOnly = 10394
+        GartaNia_ucOUItems_OpenDocument = 10395
+        GartaNia_ucOUItems_LocateDocumentInMyTree = 10396
+        FreeTextSearch = 10397
+        CustomNaming = 10398
+        ' Further members that callers use, numbered after the last value in order of first use.
+        Advanced = 10399
+        CompanyExplorerView = 10400
+        PersonExplorerView = 10401
+        NotEmptyClipboardYes = 10402
+        NotEmptyClipboardNo = 10403
+        NotEmptyClipboardNever = 10404
     End Enum
 End Namespace

@@ -31,7 +31,9 @@ Partial Public Class Values
             ' returns DropDownValueNew, and DNWE_BooleanFlag_MFA_Token_Code_Lifetime_Seconds
             ' returns DropDownValueNew as well.
             Select Case setting
-                Case SettingEnum.Identifier
+                ' The web service timeouts are whole seconds; the provider reads them on every call,
+                ' so they must load with the other values (untyped, each read went back to the server).
+                Case SettingEnum.Identifier, SettingEnum.WebServiceTimeout, SettingEnum.DecupleWebServiceTimeoutSeconds
                     Return SettingValueType.IntegerValue
                 Case SettingEnum.DNWE_ApplicationTitle, SettingEnum.DNWE_Additional_ApplicationTitle, SettingEnum.DNWE_Disable_Printing_Watermark,
             SettingEnum.DNWE_Disable_Mailing_Watermark, SettingEnum.Disabled_DocumentMoving_Watermark_Watermark_String
@@ -647,6 +649,12 @@ Partial Public Class Values
                      SettingEnum.DNWE_Maintenance_Message,
                      SettingEnum.DNWE_Maintenance_Title
                     Return SettingValueType.StringValue
+                ' The drop-down settings the Outlook e-mail import reads; each of its readers takes the
+                ' value as a DropDownValueNew.
+                Case SettingEnum.OutlookExtensionMainMessage, SettingEnum.OutlookEmailAddress, SettingEnum.UniqueDocumentTitles,
+                     SettingEnum.CheckPDFPassword, SettingEnum.AutoCopySelectedPartsForEmailMessages, SettingEnum.EnableDocumentTagging,
+                     SettingEnum.CreatedLocalTime, SettingEnum.LastEditedLocalTime, SettingEnum.PublishedLocalTime
+                    Return SettingValueType.DropDownValueNew
                 ' Defined settings that appear in no Case end here. IsSettingMandatory treats
                 ' Unknown as mandatory, so an enum member that is never added to this list becomes
                 ' mandatory by default.

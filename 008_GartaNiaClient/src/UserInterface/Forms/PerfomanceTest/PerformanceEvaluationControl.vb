@@ -59,7 +59,7 @@ Public Class PerformanceEvaluationControl
             Select Case status
                 ' Only a test that is starting, progressing or just completed is marked failed.
                 ' Other states are left as they are.
-                Case StatusOfRun.CurrentTestStarting, StatusOfRun.CurrentTestProgressing, StatusOfRun.CurrentTestCompleted
+                Case StatusOfRun.CurrentTestStarted, StatusOfRun.InterimFinish, StatusOfRun.CurrentTestFinished
                     Me.CurrentRunTestInfoList.CurrProgressTestsInfo.StatusOfRun = StatusOfRun.CurrentTestFaileded
             End Select
         End If
@@ -307,7 +307,7 @@ Public Class PerformanceEvaluationControl
                 If TypeOf (sourceNode) Is Nodes.Document Then
                     sourceNode = Nothing
                 ElseIf TypeOf (sourceNode) Is Nodes.FileFolder AndAlso
-                DirectCast(sourceNode, Nodes.FileFolder).FolderType = FileFolder.FolderTypes.Media Then
+                DirectCast(sourceNode, Nodes.FileFolder).FolderType = Fundamentals.Model.FileFolder.FolderTypes.Media Then
                     MyBase.MsgBox("Media folder cannot be the target node for uploading temporary documents",
                                   MsgBoxStyle.Exclamation,
                                   "Information")
@@ -330,11 +330,11 @@ Public Class PerformanceEvaluationControl
                 Return Jobs.ChooseLocation
             Case Else
         End Select
-        Dim listOfDialogButtons As List(Of DevComponents.DotNetBar.GartaNiaTaskDialog.DialogButton)
+        Dim listOfDialogButtons As List(Of GartaNiaTaskDialog.DialogButton)
 
-        listOfDialogButtons = New List(Of DevComponents.DotNetBar.GartaNiaTaskDialog.DialogButton)
+        listOfDialogButtons = New List(Of GartaNiaTaskDialog.DialogButton)
 
-        Dim dialogButtonChooseLocation = New DevComponents.DotNetBar.GartaNiaTaskDialog.DialogButton With _
+        Dim dialogButtonChooseLocation = New GartaNiaTaskDialog.DialogButton With _
                             {
                              .MainText = "Choose the location",
                              .SubText = "Go back and choose the target node for temporary documents.",
@@ -364,18 +364,18 @@ Public Class PerformanceEvaluationControl
         ' The skip option is offered only when at least one selected test is not an upload test.
         ' Skipping with only upload tests selected would leave nothing to run.
         If createImage Then
-            Dim dialogButtonSkipDocumentsTest = New DevComponents.DotNetBar.GartaNiaTaskDialog.DialogButton With _
+            Dim dialogButtonSkipDocumentsTest = New GartaNiaTaskDialog.DialogButton With _
                             {
                              .MainText = "Run evaluation tests",
                              .SubText = "Run evaluation tests anyway. " &
                                         "Tests which require the creation of temporary documents will be skipped.",
-                             .Image = Client.Images.GetBitmap(Fundamentals.enums.Images.DialogWarning)
+                             .Image = Client.Images.GetBitmap(Fundamentals.enums.Images.Warning)
                             }
             dialogButtonSkipDocumentsTest.ExecutionTag = Jobs.ContinueWithoutDocumentsTest.ToString
             listOfDialogButtons.Add(dialogButtonSkipDocumentsTest)
         End If
         Dim dialogButtonCancel =
-            New DevComponents.DotNetBar.GartaNiaTaskDialog.DialogButton With _
+            New GartaNiaTaskDialog.DialogButton With _
                             {
                              .MainText = "Cancel",
                              .SubText = "Return to the main form.",
@@ -384,7 +384,7 @@ Public Class PerformanceEvaluationControl
         dialogButtonCancel.ExecutionTag = Jobs.Cancel.ToString
         listOfDialogButtons.Add(dialogButtonCancel)
 
-        Dim r As New DevComponents.DotNetBar.GartaNiaTaskDialog()
+        Dim r As New GartaNiaTaskDialog()
         With r
 
             .Title = "Options to run selected tests"

@@ -1139,7 +1139,7 @@ Namespace UserInterface.Forms.PerfomanceTest
                 p = Nothing
             End If
 
-            newDocument = Fundamentals.Model.Document.CreateDocumentFromUploadedFile(newDocument, sourcePathString, MyApplication.Provider.Clone, Nothing, System.Globalization.CultureInfo.CurrentCulture.Name, CreateDocumentType.Document, False, True, 0, 1, False, resultString, Part.Part.CopyPartsFromDocumentToParentFile.ConsiderOnlyTheFirst, metaform, Nothing, False, False, "{0}")
+            newDocument = Fundamentals.Model.Document.CreateDocumentFromUploadedFile(newDocument, sourcePathString, MyApplication.Provider.Clone, Nothing, System.Globalization.CultureInfo.CurrentCulture.Name, CreateDocumentType.Publish, False, True, 0, 1, False, resultString, Fundamentals.Model.Part.Part.CopyPartsFromDocumentToParentFile.ConsiderOnlyTheFirst, metaform, Nothing, False, False, "{0}")
             Return newDocument
         End Function
 

@@ -949,6 +949,9 @@ Namespace Model.HierachyItems.Organization
             XlsTemplate = 5
             Document = 6
             MergeSourceTemplate = 7
+            ' Further members that callers use, numbered after the last value in order of first use.
+            Owner = 8
+            Reference = 9
         End Enum
 
     End Class

@@ -508,9 +508,12 @@ Namespace Model.Providers.WebService
                 webServiceHeader.Username = Me.UserName
                 webServiceHeader.Password = Me.Password
             End If
-            ' The SID of the current Windows identity is sent with every custom call, so this path
-            ' requires Windows.
-            webServiceHeader.SID = WindowsIdentity.GetCurrent().User.Value
+            ' The SID of the current Windows identity is sent with every custom call. Where the
+            ' runtime cannot give it (Mono), the SID is left unset and the call goes on.
+            Try
+                webServiceHeader.SID = WindowsIdentity.GetCurrent().User.Value
+            Catch ex As Exception When TypeOf ex Is NotImplementedException OrElse TypeOf ex Is PlatformNotSupportedException
+            End Try
 
             ' Same ten-minute touch rule as in Execute_PerformWCFCall.
             If Session.LastUsed.AddMinutes(10) < DateTime.Now Then

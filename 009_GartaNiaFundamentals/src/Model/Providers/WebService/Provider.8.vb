@@ -321,6 +321,10 @@ Namespace Model.Providers.WebService
 			NotAvailableForCurrentUser
 			NotAvailableForADUser
 			DatabaseNotAccessible
+			' Further members that the Office add-in (015) checks: the server refused the credentials,
+			' or its answer could not be read.
+			NotAuthorized
+			NonDecodableServerResponse
 		End Enum
 
 #End Region
