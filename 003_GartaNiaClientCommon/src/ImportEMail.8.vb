@@ -255,6 +255,9 @@ Partial Public Class ImportEMail
             ' room around the caption.
             textSize = TextRenderer.MeasureText(g, Me.SaveAttachmentColumn.HeaderText & "uu", Font)
         End Using
+        ' Widened first: Mono's MinimumWidth does not widen a narrower column, and a later
+        ' width below the minimum then throws.
+        If SaveAttachmentColumn.Width < textSize.Width Then SaveAttachmentColumn.Width = textSize.Width
         SaveAttachmentColumn.MinimumWidth = textSize.Width
 
         LockCheckBox.Text = Label.GetLabel("@ImportEmail_LockDocument")

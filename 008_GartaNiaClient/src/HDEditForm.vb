@@ -40,7 +40,7 @@ Public Class HDEditForm
         HDFolderBrowserDialog.Description = Label.GetLabel("@General_SelectGlobalHDFolder")
 
         'Set global/user setting.
-        Dim fullPaths As String = CType(GartaNia.Fundamentals.Model.Settings.AllSettings(SettingEnum.GetHomeDirList).Value, Setting.StringValue).Value(TypeSetting.StringValue)
+        Dim fullPaths As String = CType(GartaNia.Fundamentals.Model.Settings.AllSettings(SettingEnum.GetHomeDirList).Value, GartaNia.Fundamentals.Model.Setting.StringValue).Value(TypeSetting.StringValue)
         SettingTextBoxX.Text = fullPaths
 
         ' A set User switches to per-user mode and replaces the global value loaded above, so this
@@ -66,7 +66,7 @@ Public Class HDEditForm
     Private Sub SaveButtonItem_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles SaveButtonItem.Click
 
         If Me.User Is Nothing Then
-            Dim globalSetting As Setting.Setting = GartaNia.Fundamentals.Model.Settings.AllSettings(SettingEnum.GetHomeDirList)
+            Dim globalSetting As GartaNia.Fundamentals.Model.Setting.Setting = GartaNia.Fundamentals.Model.Settings.AllSettings(SettingEnum.GetHomeDirList)
             globalSetting.Value.SetValueString(TypeSetting.StringValue) = SettingTextBoxX.Text
             globalSetting.Value.Save()
         Else '-- user specific folder

@@ -66,7 +66,7 @@ Public Class HDManagerForm
     Private Sub UpdateGlobalSrttingLabel()
 
         ' The pattern setting must hold a StringValue; any other value type makes this cast throw.
-        Dim Pattern As String = CType(GartaNia.Fundamentals.Model.Settings.AllSettings(SettingEnum.HomeDirectoryPattern).Value, StringValue).Value
+        Dim Pattern As String = CType(GartaNia.Fundamentals.Model.Settings.AllSettings(SettingEnum.HomeDirectoryPattern).Value, StringValue).Value(TypeSetting.StringValue)
 
         GlobalSettingLabelX.Text = GetLabel("@General_HDGlobalSettingPattern") & " " & Pattern
     End Sub

@@ -26,7 +26,9 @@ Partial Public Class Engine
             Result = True
         ElseIf Not String.IsNullOrEmpty(path) Then
             ' The match ignores case and looks anywhere in the path. formLoginUsed is never read,
-            ' and an empty path never allows auto-login.
+            ' and an empty path never allows auto-login. A path with the "/" separator (Mono) is
+            ' matched as its "\" form.
+            path = path.Replace(IO.Path.DirectorySeparatorChar, "\"c)
             If path.ToLower.Contains("GartaNia\Read Only".ToLower()) OrElse path.ToLower.Contains("GartaNia\Checked Out".ToLower()) Then
                 Result = True
             End If
@@ -338,9 +340,10 @@ Partial Public Class Engine
     ''' refreshed so that its buttons leave the "Connecting..." state for the state the check set.
     ''' </summary>
     Private Sub ConnectionCheckBackgroundWorker_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs)
-        Dim resultError As Boolean = e.Error IsNot Nothing OrElse (TypeOf e.Result Is Boolean AndAlso CBool(e.Result))
+        ' DoWork hands on True (its resultError) when the server was reached or the login succeeded.
+        Dim resultError As Boolean = e.Error Is Nothing AndAlso TypeOf e.Result Is Boolean AndAlso CBool(e.Result)
         Track("ConnectionCheckBackgroundWorker_RunWorkerCompleted. ResultError = " & resultError.ToString())
-        ConnectionEstablished = Not resultError AndAlso Provider IsNot Nothing
+        ConnectionEstablished = resultError AndAlso Provider IsNot Nothing
         If Check_AddinModule_InAddinBeginShutdown("ConnectionCheckBackgroundWorker_RunWorkerCompleted") Then
             Return
         End If

@@ -70,6 +70,13 @@ Namespace DevComponents.DotNetBar
         Public Property PaddingRight As Integer
         Public Property PaddingTop As Integer
         Public Property PaddingBottom As Integer
+        ''' <summary>Items that do not fit are offered in a "more items" menu.</summary>
+        Public Property DisplayMoreItemsOnMenu As Boolean
+
+        ''' <summary>Lays the bar's items out again.</summary>
+        Public Sub RecalcSize()
+            PerformLayout()
+        End Sub
     End Class
 
     ''' <summary>A bar holding the context menus of a form; its items show as pop-up menus.</summary>
@@ -178,6 +185,9 @@ Namespace DevComponents.DotNetBar
         Private ReadOnly _items As SubItemsCollection
         Private ReadOnly _qat As SubItemsCollection
         Private _selected As RibbonTabItem
+
+        ''' <summary>The tab groups are shown above their tabs.</summary>
+        Public Property TabGroupsVisible As Boolean
 
         Public Event SelectedRibbonTabChanged As EventHandler
         Public Event BeforeCustomizeMenuPopup As EventHandler(Of RibbonCustomizeEventArgs)

@@ -11,6 +11,8 @@ Namespace DevComponents.Editors
         Public Property Image As Image
         Public Property Tag As Object
         Public Property FontSize As Single
+        ''' <summary>The value the entry stands for.</summary>
+        Public Property Value As Object
 
         Public Sub New()
         End Sub

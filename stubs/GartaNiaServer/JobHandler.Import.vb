@@ -1,9 +1,11 @@
-' Stands in for the document jobs of the GartaNia application server that an import (the e-mail
-' import wizard of the client and the Outlook add-in) runs, and for the document tables and the
-' document store of its database: the uploaded content in packages (kept as DocumentContent
-' records: path, extension, size, mD5 and the bytes in base64), the documents created from it
-' (Document records, a Document node in the tree and a first DocumentVersion that points at the
-' content), and the responsible form field. What the client uploads and creates is what it loads.
+' Stands in for the jobs of the GartaNia application server that the e-mail import runs (the
+' import wizard of the client and the Outlook add-in), and for the tables and document store of its
+' database behind them: the content uploaded in packages (DocumentContent records: path,
+' extension, size, mD5 and the bytes in base64), the documents created from it (Document records,
+' a Document node in the tree and a first DocumentVersion that points at the content), the paths
+' of tree nodes, where a sender's mail was filed (DestinationLog records), the responsible form
+' field, and what the wizard reads when it opens (the user's preferences, document directions and
+' types, Outlook exclusions). What the client uploads and creates is what it loads.
 Imports System.Security.Cryptography
 
 Partial Public Class JobHandler
@@ -26,6 +28,16 @@ Partial Public Class JobHandler
                 Return String.Empty
             Case "MetaForm_Field_Model_LoadResponsibleField"
                 Return ObjectAnswer(_Data.Records("Field").FirstOrDefault(Function(f) CStr(f.Attribute("name")) = "Responsible"))
+
+            ' ---- what the e-mail import wizard reads when it opens ----
+            Case "LoadPreferencesByUserIdNew"
+                Return ListAnswer(_Data.Records("UserPreferences").Where(Function(r) CStr(r.Attribute("userId")) = P_(p, "userId") AndAlso CStr(r.Attribute("type")) = P_(p, "type")))
+            Case "GetDocumentDirectionList"
+                Return ListAnswer(_Data.Records("DocumentDirection"))
+            Case "DocumentType_LoadAll"
+                Return ListAnswer(_Data.Records("DocumentType"))
+            Case "GetAllOutlookExclusion"
+                Return ListAnswer(_Data.Records("OutlookExclusion"))
         End Select
         Return Nothing
     End Function

@@ -80,6 +80,8 @@ Partial Public Class JobHandler
             Case "User_LoadById"
                 Return ObjectAnswer(_Data.FindUser("userId", P_(p, "userId")))
             Case "User_LoadByAccount"
+                ' By account alone (userAccount), or by account and domain (JobHandler.Addin.vb).
+                If p.ContainsKey("account") Then Return ObjectAnswer(FindUserByAccountAndDomain(P_(p, "account"), P_(p, "domain")))
                 Return ObjectAnswer(_Data.FindUser("account", P_(p, "userAccount")))
             Case "User_LoadBySID"
                 Return ObjectAnswer(_Data.FindUser("sid", P_(p, "sid")))
@@ -149,8 +151,13 @@ Partial Public Class JobHandler
 
             ' ---- an import: content uploaded in packages, the documents made from it (JobHandler.Import.vb) ----
             Case "UploadDocumentContentPackageContent", "GetDocumentContentPackageContent", "DocumentImportCreateFromEmailAttachment",
-                 "MetaForm_Field_Model_LoadResponsibleField", "GetPathPathElement", "SaveEmailDestinationLog"
+                 "MetaForm_Field_Model_LoadResponsibleField", "GetPathPathElement", "SaveEmailDestinationLog", "GetAllOutlookExclusion", "DocumentType_LoadAll", "GetDocumentDirectionList", "LoadPreferencesByUserIdNew"
                 Return RunImportJob(name, p, caller)
+
+            ' ---- the Office add-in: checked-out documents, configurations, integrations (JobHandler.Addin.vb) ----
+            Case "LoadCheckedOutDocuments", "WebService_Configuration_LoadConfigurationByType", "IntegrationAutomaticFileCreationLoadAll",
+                 "JobSignerRoleTypeLoadAll"
+                Return RunAddinJob(name, p, caller)
 
             ' ---- the server's general data: its version, and the session's admin mode ----
             Case "Invariant_Check_ServerVersion"

@@ -109,11 +109,14 @@ Namespace Global.GartaNia.Client.App
         ''' <summary>The form the progress window is shown over; the active form when Nothing.</summary>
         Public Property ActiveForm As System.Windows.Forms.Form
 
-        ''' <summary>The progress window while it is shown; Nothing otherwise.</summary>
-        Public ReadOnly Property ProgressForm As ProgressForm
+        ''' <summary>The progress window while it is shown; Nothing otherwise (a caller may drop it after EndProgress).</summary>
+        Public Property ProgressForm As ProgressForm
             Get
                 Return _ProgressForm
             End Get
+            Set(value As ProgressForm)
+                _ProgressForm = value
+            End Set
         End Property
 
         Public ReadOnly Property IsRunning As Boolean

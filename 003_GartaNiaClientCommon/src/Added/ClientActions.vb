@@ -7,7 +7,7 @@ Namespace Global.GartaNia.Client.ActionModel
     ''' Runs an action (ActionBase): New Action(item).Execute runs the job of item and leaves the
     ''' id of what it made in item.ActionId.
     ''' </summary>
-    Public Class Action
+    Partial Public Class Action
         Public Enum ActionType
             None = 0
             Create
@@ -310,9 +310,7 @@ End Namespace
 
 Namespace Global.GartaNia.Client.UserInterface.Import
     ''' <summary>The limit on the number of documents the import puts into one location.</summary>
-    Public NotInheritable Class ImportWizard
-        Private Sub New()
-        End Sub
+    Partial Public NotInheritable Class ImportWizard
 
         ''' <summary>The most documents one file or folder may hold after an import.</summary>
         Public Const MaxCountOfDocumentsInLocation As Integer = 10000

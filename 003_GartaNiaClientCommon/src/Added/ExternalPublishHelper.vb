@@ -2,7 +2,7 @@
 ' holds it): a document that gets a new version is published again on every site it is published on.
 
 Namespace Global.GartaNia.Client.UserInterface.Forms.ExternalPublish
-    Public NotInheritable Class ExternalPublishHelper
+    Partial Public NotInheritable Class ExternalPublishHelper
         Private Sub New()
         End Sub
 

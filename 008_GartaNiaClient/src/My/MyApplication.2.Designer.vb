@@ -55,7 +55,7 @@ Namespace My
         End Sub
 
         Public Function GetPreviewCacheClearOrder() As Fundamentals.Model.Setting.SettingDropDownItemNew
-            Return CType(Fundamentals.Model.Settings.AllSettings(1012).Value, Fundamentals.Model.Setting.DropDownValueNew).Value
+            Return CType(Fundamentals.Model.Settings.AllSettings(1012).Value, Fundamentals.Model.Setting.DropDownValueNew).Value(Fundamentals.Model.Setting.TypeSetting.UserSetting)
         End Function
 
         Private Sub ClearPreviewCache()

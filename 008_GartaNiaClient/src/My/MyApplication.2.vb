@@ -309,7 +309,7 @@ Namespace My
                         End Try
                         Exit Sub
                     End If
-                    Dim logException_For_GetUnsended As GartaNia.Fundamentals.Model.Collections.LogException.LogExceptionCollection = Nothing
+                    Dim logException_For_GetUnsended As GartaNia.Fundamentals.Model.Log.LogExceptionCollection = Nothing
 
                     Dim totalExceptionItems As Int32 = 0
                     Track("Start LogException.GetUnsended}")
@@ -409,7 +409,7 @@ Namespace My
                     execSpeedWatchStoreFeatureTrack.Start()
                     Dim countOfFeatureTracks As Int32 = 0
                     Try
-                        Dim FeatureTracks As GartaNia.Fundamentals.Model.Collections.FeatureTrack.FeatureTrackCollection = Nothing
+                        Dim FeatureTracks As GartaNia.Fundamentals.Model.FeatureTrack.FeatureTrackCollection = Nothing
 
                         Track("Start FeatureTrack.LoadPreviousWeeks}")
                         GartaNia.Client.Common.MyApplication.TrackIfSlow("FeatureTrack.LoadPreviousWeeks", timeLimit_ms, Sub()
@@ -497,7 +497,7 @@ Namespace My
             ' 60 * 60 * 24 * 7 = 604800 seconds, i.e. seven days.
             Dim day7_as_seconds As Integer = 60 * 60 * 24 * 7
 
-            GartaNia.Client.Functions.CommonFunctions.SendStatisticsToTemporaryLicenseService(provider, environmentStatistics, day7_as_seconds)
+            SendStatisticsToTemporaryLicenseService(provider, environmentStatistics, day7_as_seconds)
         End Sub
 
         ''' <summary>

@@ -70,7 +70,7 @@ Namespace My
                 OfflineStorage.OfflineRootPathSettingString = Common.MyApplication.ClientConfiguration.OfflineRootFolder
             End If
             CreateOfflineProvider()
-            Setting.Value.LoadNew(Provider, Common.MyApplication.ApplicationUserPreferences)
+            Global.GartaNia.Fundamentals.Model.Setting.Value.LoadNew(Provider, Common.MyApplication.ApplicationUserPreferences)
             GartaNiaExplorer.SettingStart()
             PermissionStart()
 

@@ -181,7 +181,7 @@ Namespace My
             Else
                 Dim languageSetting As Fundamentals.Model.Setting.Setting = Fundamentals.Model.Settings.AllSettings(Fundamentals.Model.Setting.SettingEnum.Setting39_Language)
                 If Not languageSetting Is Nothing Then
-                    languageFromSettings = DirectCast(languageSetting.Value, Fundamentals.Model.Setting.GartaNiaObjectListValue(Of Fundamentals.Model.Localization.Language)).Value(UserOrGlobal:=Fundamentals.Model.Setting.TypeSetting.Global)
+                    languageFromSettings = DirectCast(languageSetting.Value, Fundamentals.Model.Setting.GartaNiaObjectListValue(Of Fundamentals.Model.Localization.Language)).Value(typeSetting:=Fundamentals.Model.Setting.TypeSetting.Global)
                     languageString = Str(languageFromSettings).Trim
                 End If
             End If

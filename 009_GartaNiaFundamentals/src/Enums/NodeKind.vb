@@ -31,7 +31,9 @@ Public Enum NodeKind
 	Shortcutlist = 18
 	NoArchiveFolder = 19
 	DraggingDummy = 20
-	Folder = 21
+	' Another name of None: a plain location of the tree (the import takes the first checked one as
+	' its primary location), as opposed to the special kinds above.
+	Folder = None
 	Shortcut = 22
     ' Further members that callers use, numbered after the last value in order of first use.
     Managed = 23

@@ -4,7 +4,7 @@ Namespace Agenda
     ''' answer comes from the committee's agenda permissions through AgendaPemissionCache, where an
     ''' administrator always passes.
     ''' </summary>
-    Public NotInheritable Class AgendaFunctions
+    Partial Public NotInheritable Class AgendaFunctions
 
         Private Sub New()
         End Sub

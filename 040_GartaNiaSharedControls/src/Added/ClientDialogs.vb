@@ -100,7 +100,7 @@ Namespace Global.GartaNia.Client.UserInterface.Forms.ExternalPublish
         Private ReadOnly _OkButton As New System.Windows.Forms.Button() With {.Dock = System.Windows.Forms.DockStyle.Bottom, .DialogResult = System.Windows.Forms.DialogResult.OK}
         Private ReadOnly _CancelButton As New System.Windows.Forms.Button() With {.Dock = System.Windows.Forms.DockStyle.Bottom, .DialogResult = System.Windows.Forms.DialogResult.Cancel}
 
-        Public Sub New(site As Fundamentals.Model.ExternalPublish.ExternalPublishSite, selectFolder As Boolean)
+        Public Sub New(site As Fundamentals.Model.ExternalPublish.ExternalPublishSite, Optional selectFolder As Boolean = True)
             Me.Site = site
             Text = If(site Is Nothing, "", site.Name)
             ClientSize = New System.Drawing.Size(420, 90)

@@ -23,7 +23,7 @@ Namespace Global.GartaNia.Client
     ''' <summary>
     ''' Helpers for controls placed on the client's forms.
     ''' </summary>
-    Public NotInheritable Class ControlsHelper
+    Partial Public NotInheritable Class ControlsHelper
         Private Sub New()
         End Sub
 

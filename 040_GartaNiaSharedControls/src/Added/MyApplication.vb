@@ -123,9 +123,10 @@ Namespace Global.GartaNia.Client.Common
             End If
         End Sub
 
-        ''' <summary>Closes the feature advertisement window; this build shows none.</summary>
-        Public Shared Sub CloseFeatureAd()
-        End Sub
+        ''' <summary>Closes the feature advertisement window; True when one was open (this build shows none).</summary>
+        Public Shared Function CloseFeatureAd() As Boolean
+            Return False
+        End Function
 
         ''' <summary>
         ''' Shows an object form (a file form) modally; when it closes with OK and afterSave is given,

@@ -4,7 +4,7 @@ Namespace Global.GartaNia.Client.Controls
     ''' also trims its text, keeping the selection, when it loses focus if TrimTextAtLostFocus.
     ''' ProcessOnPressF12 is the form designer's setting, kept for the forms that read it.
     ''' </summary>
-    Public Class TextBoxTrim
+    Partial Public Class TextBoxTrim
         Inherits Global.GartaNia.SharedControls.UserInterface.Controls.TextBoxTrimX
 
         Public Property TrimTextAtLostFocus As Boolean

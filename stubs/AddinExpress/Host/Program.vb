@@ -7,13 +7,23 @@
 ' --word it plays Word instead: a new document, the ribbon, the clicks and the task panes the add-in
 ' has Word show. Messages the add-in posts to itself are handed on between the steps.
 '
-'   xvfb-run -a mono AddinHost.exe [--word] ["Save in GartaNia" ...]
+' The add-in's modal forms are answered by Dialogs (a person's answers; the login form with the
+' account and password of --login).
+'
+'   xvfb-run -a mono AddinHost.exe [--word [--open file]] [--login account password] ["Save in GartaNia" ...]
 Module Program
 
     Private ReadOnly ExplorerRibbonId As String = "Microsoft.Outlook.Explorer"
     Private ReadOnly ReadMailRibbonId As String = "Microsoft.Outlook.Mail.Read"
 
     Function Main(ByVal args As String()) As Integer
+        Dim login As Integer = Array.IndexOf(args, "--login")
+        If login >= 0 AndAlso login + 2 < args.Length Then
+            Dialogs.Start(args(login + 1), args(login + 2))
+            args = args.Take(login).Concat(args.Skip(login + 3)).ToArray()
+        Else
+            Dialogs.Start(Nothing, Nothing)
+        End If
         If args.Length > 0 AndAlso args(0) = "--word" Then Return RunWord(args.Skip(1).ToArray())
         Dim outlookApp As New Outlook.ApplicationClass()
 
@@ -83,7 +93,16 @@ Module Program
     ''' <summary>Word: a new document, the add-in's ribbon and the buttons named in args clicked, then the task panes shown.</summary>
     Private Function RunWord(ByVal args As String()) As Integer
         Dim wordApp As New Word.ApplicationClass()
-        Dim document As Word.Document = wordApp.Documents.Add()
+        ' --open file: the document opened from that file (e.g. one checked out from GartaNia), else a new one.
+        Dim open As Integer = Array.IndexOf(args, "--open")
+        Dim document As Word.Document
+        If open >= 0 AndAlso open + 1 < args.Length Then
+            document = wordApp.Documents.Open(CObj(args(open + 1)))
+            args = args.Take(open).Concat(args.Skip(open + 2)).ToArray()
+            Console.WriteLine("Document " & document.FullName & " opened")
+        Else
+            document = wordApp.Documents.Add()
+        End If
         Dim addin As New GartaNia.Client.OutlookComAddIn.AddinModule()
         Console.WriteLine("Add-in: " & addin.AddinName & " (" & addin.Description & ")")
         addin.Connect(wordApp, ADXOfficeHostApp.ohaWord)
@@ -129,12 +148,16 @@ Module Program
 
     ''' <summary>Hands on the messages the add-in posted, letting its forms and timers run a moment.</summary>
     Private Sub Pump(ByVal addin As ADXAddinModule)
-        For round As Integer = 1 To 10
+        ' While the add-in's connection check runs (it may wait for its login form), up to a minute.
+        Dim deadline As Date = Date.Now.AddMinutes(1)
+        Dim round As Integer = 0
+        Do
             System.Windows.Forms.Application.DoEvents()
             Dim count As Integer = addin.DispatchMessages()
             If count > 0 Then Console.WriteLine("  " & count & " message(s) handed to OnSendMessage")
             Threading.Thread.Sleep(50)
-        Next
+            round += 1
+        Loop While round < 10 OrElse (GartaNia.Client.OutlookComAddIn.Engine.ConnectionCheckInProgress AndAlso Date.Now < deadline)
     End Sub
 
     ''' <summary>Asks every button and menu for Visible, Enabled and Caption in the window, as the ribbon does.</summary>

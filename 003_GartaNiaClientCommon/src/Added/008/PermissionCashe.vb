@@ -70,6 +70,12 @@ Namespace Global.GartaNia.Client.ClientObjects
         ''' <summary>The functions the user userId may use on the object recordId of table tableId (loaded from the server).</summary>
         Public Sub New(tableId As Global.GartaNia.Fundamentals.Enums.TableId, recordId As Integer, userId As Integer, Optional provider As Global.GartaNia.Fundamentals.Model.Provider = Nothing)
             Me.New(Global.GartaNia.Fundamentals.Model.Permission.Permission.LoadPermission(If(provider, Global.GartaNia.Client.Common.MyApplication.Provider), tableId, recordId, userId))
+            Me.TableId = tableId
+            Me.RecordId = recordId
         End Sub
+
+        ''' <summary>The table and the record the permissions were loaded for (0 when built from a table of functions).</summary>
+        Public ReadOnly Property TableId As Global.GartaNia.Fundamentals.Enums.TableId
+        Public ReadOnly Property RecordId As Integer
     End Class
 End Namespace

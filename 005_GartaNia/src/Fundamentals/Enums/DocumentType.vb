@@ -66,7 +66,8 @@ Namespace Fundamentals.Enums
         MergeTemplate = LetterMergeTemplate
         Annotated = AgendaAnnotatedDocument
         AgendaItem = 55
-        DotxDocument = 56
+        ' The Office add-in names a template (.dotx) being edited so; the same type as Template.
+        DotxDocument = Template
         ' Further members that callers use, numbered after the last value in order of first use.
         TextMergeTemplate = 57
         Spreadsheet = 58

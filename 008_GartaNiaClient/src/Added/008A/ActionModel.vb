@@ -264,7 +264,7 @@ Namespace ActionModel
     End Class
 
     ''' <summary>The jobs of the user defined menus.</summary>
-    Public Class UserDefinedMenuAction
+    Partial Public Class UserDefinedMenuAction
         Inherits ActionBase
     End Class
 
@@ -279,7 +279,7 @@ Namespace ActionModel
     End Class
 
     ''' <summary>The form folder jobs.</summary>
-    Public Class FormFolderAction
+    Partial Public Class FormFolderAction
         Inherits ActionBase
     End Class
 

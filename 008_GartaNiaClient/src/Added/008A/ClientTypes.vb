@@ -177,7 +177,7 @@ Namespace UserInterface.Feature
     ''' Shown in the document area in place of a feature the server does not offer: the feature's
     ''' code and the server's message about it.
     ''' </summary>
-    Public Class ServerFeatureAd
+    Partial Public Class ServerFeatureAd
         Inherits UserControl
 
         Public ReadOnly Property FeatureCode As Integer

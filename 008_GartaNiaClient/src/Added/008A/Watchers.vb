@@ -43,7 +43,7 @@ Namespace Watchers
     ''' children of a node are loaded again, a node is updated, removed or selected. Only nodes
     ''' that a tree has loaded are touched.
     ''' </summary>
-    Public NotInheritable Class GartaniaTreeNodeWatcher
+    Partial Public NotInheritable Class GartaniaTreeNodeWatcher
         Private Sub New()
         End Sub
 

@@ -105,15 +105,15 @@ Namespace UI.GartaniaTreeView
             Nodes.Clear()
             _RootKinds.Clear()
             If Provider Is Nothing Then Return
-            AddRoot(Fundamentals.Enums.VirtualNodeType.AddressBookRoot, "@Addressbook_AddressBook", CurrentTypeNode.GartaNiaAddressBook)
-            AddRoot(Fundamentals.Enums.VirtualNodeType.AllUsersRoot, "@Addressbook_AllUsers", CurrentTypeNode.AllUsers)
-            AddRoot(Fundamentals.Enums.VirtualNodeType.GroupRoot, "@Addressbook_UserGroups", CurrentTypeNode.Groups)
-            AddRoot(Fundamentals.Enums.VirtualNodeType.ContactLocalGroupRoot, "@Addressbook_LocalGroups", CurrentTypeNode.LocalGroup)
-            AddRoot(Fundamentals.Enums.VirtualNodeType.ContactADGroupRoot, "@Addressbook_ADGroups", CurrentTypeNode.ADGroup)
+            AddRoot(Fundamentals.Enums.VirtualNodeType.AddressBookRoot, "@Settings_Addressbook", CurrentTypeNode.GartaNiaAddressBook)
+            AddRoot(Fundamentals.Enums.VirtualNodeType.AllUsersRoot, "@General_GroupsAndUsers", CurrentTypeNode.AllUsers)
+            AddRoot(Fundamentals.Enums.VirtualNodeType.GroupRoot, "@General_Groups", CurrentTypeNode.Groups)
+            AddRoot(Fundamentals.Enums.VirtualNodeType.ContactLocalGroupRoot, "@General_LocalGroups", CurrentTypeNode.LocalGroup)
+            AddRoot(Fundamentals.Enums.VirtualNodeType.ContactADGroupRoot, "@General_ADGroups", CurrentTypeNode.ADGroup)
             AddRoot(Fundamentals.Enums.VirtualNodeType.ContactEntraIdGroupRoot, "@Addressbook_EntraIdGroups", CurrentTypeNode.EntraIdGroup)
             AddRoot(Fundamentals.Enums.VirtualNodeType.LetterMailingListsRoot, "@Addressbook_LetterMailingLists", CurrentTypeNode.LetterMailingLists)
             AddRoot(Fundamentals.Enums.VirtualNodeType.SearchCriteriaRoot, "@Addressbook_SearchCriteria", CurrentTypeNode.LetterSearchCriteria)
-            AddRoot(Fundamentals.Enums.VirtualNodeType.SearchRoot, "@Addressbook_SearchResults", CurrentTypeNode.SearchRoot)
+            AddRoot(Fundamentals.Enums.VirtualNodeType.SearchRoot, "@General_SearchResults", CurrentTypeNode.SearchRoot)
         End Sub
 
         Private Sub AddRoot(virtualType As Fundamentals.Enums.VirtualNodeType, labelKey As String, kind As CurrentTypeNode)

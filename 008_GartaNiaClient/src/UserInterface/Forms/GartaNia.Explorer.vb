@@ -236,11 +236,11 @@ Partial Public Class GartaNiaExplorer
 
         Else
 
-            Dim objSelectedFiles As GartaNiaObjectList(Of Fundamentals.Model.File) = GetSelectedFiles()
+            Dim objSelectedFiles As GartaNiaObjectList(Of Fundamentals.Model.Nodes.File) = GetSelectedFiles()
             If objSelectedFiles Is Nothing OrElse Not objSelectedFiles.Count = 1 Then
                 Return DialogResult.Cancel
             End If
-            Dim objFile As Fundamentals.Model.File = objSelectedFiles(0)
+            Dim objFile As Fundamentals.Model.Nodes.File = objSelectedFiles(0)
 
             If FilePermission(objFile.Id).HasPermission([Function].PORTAL_CHANGE_SHARE_FILE) Then
                 Dim objAction As New FileAction()
@@ -455,19 +455,19 @@ Partial Public Class GartaNiaExplorer
                     haveViewlogPermision = CanViewLogOfItem(selectedOUItem)
                 End If
                 If haveViewlogPermision Then
-                    Dim objLogForm As Log.Log = Nothing
+                    Dim objLogForm As Logs.Log = Nothing
                     If TypeOf selectedItems Is NodeBase Then
                         ' A signable document opens the log without a node, with only the initial
                         ' action type set.
                         If DirectCast(selectedItems, NodeBase).NodeType = NodeType.SignableDocument Then
-                            objLogForm = New Log.Log
+                            objLogForm = New Logs.Log
                             objLogForm.InitialActionType = 110 'Action.All
                         Else
-                            objLogForm = New Log.Log(DirectCast(selectedItems, NodeBase))
+                            objLogForm = New Logs.Log(DirectCast(selectedItems, NodeBase))
                         End If
                     End If
                     If TypeOf selectedItems Is OUItem Then
-                        objLogForm = New Log.Log(DirectCast(selectedItems, OUItem))
+                        objLogForm = New Logs.Log(DirectCast(selectedItems, OUItem))
                     End If
 
                     If objLogForm IsNot Nothing Then

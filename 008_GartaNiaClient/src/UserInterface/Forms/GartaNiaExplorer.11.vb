@@ -116,7 +116,7 @@ Partial Public Class GartaNiaExplorer
                                             ' the tag is the only field that differs between the
                                             ' two hotkeys: "2" for certified and "1" for revision.
                                             Dim documentAction As ActionBase = New DocumentAction(Nothing)
-                                            documentAction.Job = Job.Open
+                                            documentAction.Job = Global.GartaNia.Fundamentals.Enums.Job.Open
                                             Select Case hotKeyAction
                                                 Case HotKey.HotKeyAction.ShowDocumentCertifiedVersions
                                                     documentAction.UserDefinedTag = (2).ToString()

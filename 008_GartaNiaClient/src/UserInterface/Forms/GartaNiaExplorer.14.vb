@@ -290,7 +290,7 @@ Namespace UserInterface.Forms
                 Dim cnContainDocument As Boolean
                 ' Any node type other than Document blocks showing, not only folders; folders are
                 ' already excluded by SelectedFoldersCount above.
-                cnContainDocument = MediaExplorer.SelectedItems.Where(Function(o) o.NodeType <> Fundamentals.Enums.Node.Document).Count > 0
+                cnContainDocument = MediaExplorer.SelectedItems.Where(Function(o) o.NodeType <> Fundamentals.Enums.NodeType.Document).Count > 0
 
                 If Not cnContainDocument AndAlso Not cnTemplateReference Then
                     ' Check if a bunch of links is selected                    

@@ -35,7 +35,7 @@ Namespace UserInterface.Forms
 
 			If Not OUItem Is Nothing AndAlso OUItem.Type = NodeType.Document Then
 				' Document
-				Dim oCheckPermission As New GartaNia.Client.Document.CheckPermission(OUItem.GetDocument)
+				Dim oCheckPermission As New Global.GartaNia.Fundamentals.Model.Document.CheckPermission(OUItem.GetDocument)
 				' Upload is allowed only when neither the document nor its parent file is locked,
 				' the document is not native, the user may check it out, and nobody has it checked
 				' out (CheckOutToId = 0).

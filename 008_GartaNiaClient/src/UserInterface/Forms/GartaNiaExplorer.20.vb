@@ -472,7 +472,7 @@ Partial Public Class GartaNiaExplorer
                 ' selected, so the selection lands inside the open meeting.
                 If document.AgendaItem.FolderType = AgendaCommitteeChild.Meeting Then
                     If Not Me.AgendaExplorer Is Nothing Then
-                        Me.AgendaExplorer.EditMeetingInBuiltInEditor(document.AgendaItem.Meeting)
+                        Me.AgendaExplorer.EditMeetingInBuiltInEditor(document.AgendaItem.Meeting(True))
                         Me.AgendaExplorer.SelectAgendaObject(document)
                     End If
                 Else

@@ -83,7 +83,7 @@ Partial Public Class GartaNiaExplorer
         Else
             Dim user As Integer = Common.MyApplication.Provider.UserId
 
-            If document.AgendaItem.Committee Is Nothing Then
+            If document.AgendaItem.Committee(True) Is Nothing Then
                 result = False
                 message = GartaNia.Client.Label.GetLabel("@Agenda_CommitteeMovedOrDeleted", {document.Number})
             Else
@@ -131,7 +131,7 @@ Partial Public Class GartaNiaExplorer
                             message = GartaNia.Client.Label.GetLabel("@Agenda_NoAccessToFixedItemsFolder", {document.Number})
                         End If
                     ElseIf result Then
-                        If Not GartaNia.Functions.Permission.AgendaViewCache.CanViewItems(Common.MyApplication.Provider, user, document.AgendaItem.CommitteeId, document.AgendaItem.LockedType) Then
+                        If Not GartaNia.Functions.Permission.AgendaViewCache.CanViewItems(Common.MyApplication.Provider, Common.MyApplication.Provider.CurrentUser, document.AgendaItem.CommitteeId, document.AgendaItem.LockedType) Then
                             result = False
 
                             message = GartaNia.Client.Label.GetLabel("@Agenda_NoPermissionsAccessItem", {document.Number})

@@ -425,14 +425,14 @@ Partial Public Class GartaNiaExplorer
         If GartaNia.Fundamentals.Model.Setting.Values.GetSettingUseSelectedFileAsLocationForArchiving() Then
             If Item IsNot Nothing AndAlso TypeOf Item Is GartaNia.Fundamentals.Model.HierachyItems.Organization.File Then
                 'shared memory following the selected file
-                Dim sharedInfo As SharedGartaniaInformation = SharedGartaniaInformation.Initialize(Offline.OfflineStorage.GartaniaSharedInformationPath)
+                Dim sharedInfo As SharedGartaniaInformation = SharedGartaniaInformation.Initialize(Global.GartaNia.Fundamentals.Model.Providers.Offline.OfflineStorage.GartaniaSharedInformationPath)
                 ' Each file selection loads and saves the shared information at that path.
                 sharedInfo.SelectedFileId = Item.Id
                 sharedInfo.Save()
             Else
                 ' Any selection that is not a file, including no selection, writes 0, so no
                 ' earlier file Id is left as the archiving location.
-                Dim sharedInfo As SharedGartaniaInformation = SharedGartaniaInformation.Initialize(Offline.OfflineStorage.GartaniaSharedInformationPath)
+                Dim sharedInfo As SharedGartaniaInformation = SharedGartaniaInformation.Initialize(Global.GartaNia.Fundamentals.Model.Providers.Offline.OfflineStorage.GartaniaSharedInformationPath)
                 sharedInfo.SelectedFileId = 0
                 sharedInfo.Save() 'just reset this.
             End If

@@ -480,7 +480,7 @@ Partial Public Class GartaNiaExplorer
     ''' the load returns.
     ''' </summary>
     Public Sub AB_LocateUser(ByVal userId As Integer)
-        Dim loadedUser As GartaNia.Fundamentals.Model.Users.User = User.LoadById(My.MyApplication.Provider, userId, False, False)
+        Dim loadedUser As GartaNia.Fundamentals.Model.Users.User = Global.GartaNia.Fundamentals.Model.Users.User.LoadById(My.MyApplication.Provider, userId, False, False)
         AB_LocateUser(loadedUser)
     End Sub
 

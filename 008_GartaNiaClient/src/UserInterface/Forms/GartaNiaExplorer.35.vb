@@ -367,7 +367,7 @@ Partial Class GartaNiaExplorer
                                 End If
                             End If
                         Else
-                            DragDropShowReasonOfImpossibleMove(moveNodeBase, ShellDataObjectPassed.SelectedItems, Functions.MoveRejectReason.MissingDestPermission)
+                            DragDropShowReasonOfImpossibleMove(moveNodeBase, ShellDataObjectPassed.SelectedItems, Functions.MoveRejectReason.NoPermission)
                             Exit Sub
                         End If
                     ElseIf OnlyDocumentShortcutsSelected(nodesTypeObjectIdentTypeList) Then
@@ -410,7 +410,7 @@ Partial Class GartaNiaExplorer
                                 operationResults = ItemMoveHelper.MultipleMove(moveNodeBase, sourceNodes, ShellDataObjectPassed.OfflineState, False, Me, Nothing)
                                 Dim explorerWasModified As Boolean = False
 
-                                For Each operResult In CType(operationResults, Collections.ObjectModel.Collection(Of DialogResult))
+                                For Each operResult In operationResults
                                     explorerWasModified = explorerWasModified OrElse operResult = DialogResult.OK
                                 Next
 
@@ -438,7 +438,7 @@ Partial Class GartaNiaExplorer
 
 
                             Else
-                                DragDropShowReasonOfImpossibleMove(moveNodeBase, ShellDataObjectPassed.SelectedItems, Functions.MoveRejectReason.MissingDestPermission)
+                                DragDropShowReasonOfImpossibleMove(moveNodeBase, ShellDataObjectPassed.SelectedItems, Functions.MoveRejectReason.NoPermission)
                             End If
 
                         End If

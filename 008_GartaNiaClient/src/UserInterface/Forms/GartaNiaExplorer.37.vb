@@ -221,13 +221,13 @@ Namespace UserInterface.Forms
         ''' </summary>
         Private Sub MailListImportToMailListButtonItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MailListImportToMailListButtonItem.Click
             Dim defaultMailListTypeId As Integer = -1
-            Dim defaultMailListTypeIdObj As String = AllSettings(Setting.SettingEnum.MailListTypeIdDefault).Value.ValueString
+            Dim defaultMailListTypeIdObj As String = GartaNia.Fundamentals.Model.Settings.AllSettings(Setting.SettingEnum.MailListTypeIdDefault).Value.ValueString
             If String.IsNullOrEmpty(defaultMailListTypeIdObj) OrElse Not Integer.TryParse(defaultMailListTypeIdObj, defaultMailListTypeId) Then
                 defaultMailListTypeId = -1
             End If
 
             If defaultMailListTypeId = -1 Then
-                Dim settingLabel As String = GartaNia.Client.Label.GetLabel(AllSettings(Setting.SettingEnum.MailListTypeIdDefault).Label)
+                Dim settingLabel As String = GartaNia.Client.Label.GetLabel(GartaNia.Fundamentals.Model.Settings.AllSettings(Setting.SettingEnum.MailListTypeIdDefault).Label)
                 MsgBox(GartaNia.Client.Label.GetLabel("@Settings_SettingRequired", {settingLabel}), MsgBoxStyle.Critical, GartaNia.Client.Label.GetLabel("@Settings_SettingNeeded", {settingLabel}))
                 Exit Sub
             End If

@@ -165,7 +165,7 @@ Partial Public Class GartaNiaExplorer
             ' and cached, unless it resolves to the zero member, in which case it is read again on
             ' every access.
             If _SettingSearchResultMaximumNumber = Nothing Then
-                Dim settingNew As Setting.SettingDropDownItemNew = CType(GartaNia.Fundamentals.Model.Settings.AllSettings(Setting.SettingEnum.Setting_MaximalNumberOfSearchResults).Value, Setting.DropDownValueNew).Value(Setting.TypeSetting.System)
+                Dim settingNew As Global.GartaNia.Fundamentals.Model.Setting.SettingDropDownItemNew = CType(GartaNia.Fundamentals.Model.Settings.AllSettings(Global.GartaNia.Fundamentals.Model.Setting.SettingEnum.Setting_MaximalNumberOfSearchResults).Value, Global.GartaNia.Fundamentals.Model.Setting.DropDownValueNew).Value(Global.GartaNia.Fundamentals.Model.Setting.TypeSetting.System)
                 _SettingSearchResultMaximumNumber = settingNew
             End If
             Return _SettingSearchResultMaximumNumber

@@ -251,7 +251,7 @@ Partial Public Class GartaNiaExplorer
         ' Starts as True, so an empty list counts as deletable; the loop stops at the first item
         ' that is not.
         Dim deletable As Boolean = True
-        For Each ouItem In agendaItems
+        For Each ouItem As OUItem In agendaItems
             deletable = CanDeleteAgendaItem(ouItem)
 
             If Not deletable Then Exit For

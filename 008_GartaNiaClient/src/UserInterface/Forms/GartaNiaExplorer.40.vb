@@ -102,9 +102,9 @@ Partial Public Class GartaNiaExplorer
             ' UI time is whatever remains of the measured total after the server-side parts. For
             ' example, a total of 1500 with 300 network, 400 engine and 200 SQL leaves 600 for the
             ' UI.
-            SearchResults.UITime = TimeCounter.Time - SearchResults.WebServerNetworkTime - SearchResults.SearchEngineTime - SearchResults.SQLServerTime
+            SearchResults.UITime = CLng(TimeCounter.Time - SearchResults.WebServerNetworkTime - SearchResults.SearchEngineTime - SearchResults.SQLServerTime)
         ElseIf _ListSearchStatistics IsNot Nothing AndAlso _IsListSearchProcessed Then
-            _ListSearchStatistics.UITime = TimeCounter.Time - _ListSearchStatistics.WebServerNetworkTime - _ListSearchStatistics.SearchEngineTime - _ListSearchStatistics.SQLServerTime
+            _ListSearchStatistics.UITime = CLng(TimeCounter.Time - _ListSearchStatistics.WebServerNetworkTime - _ListSearchStatistics.SearchEngineTime - _ListSearchStatistics.SQLServerTime)
         End If
 
         If resultCount > 0 Then

@@ -479,10 +479,10 @@ Namespace UserInterface.Forms
             ' and only when the meeting preparation module is licensed.
             If item.ReferenceAgendaItemId > 0 AndAlso item.ReferenceDocumentFileId <= 0 Then
                 If Common.MyApplication.License.HasModule(Fundamentals.Model.License.LicenseType.MeetingPrepare) Then
-                    permissionForLocateInTree = Client.ActionModel.DocumentAction.CanShowAgendaItem(item.ReferenceDocument)
-                    permissionForShowProperties = Client.ActionModel.DocumentAction.CanEditAgendaItem(item.ReferenceDocument)
+                    permissionForLocateInTree = Client.ActionModel.DocumentAction.CanShowAgendaItem(item.ReferenceDocument(True))
+                    permissionForShowProperties = Client.ActionModel.DocumentAction.CanEditAgendaItem(item.ReferenceDocument(True))
                     ' Showing the agenda item uses the same check as locating it.
-                    permissionForShowDocument = Client.ActionModel.DocumentAction.CanShowAgendaItem(item.ReferenceDocument)
+                    permissionForShowDocument = Client.ActionModel.DocumentAction.CanShowAgendaItem(item.ReferenceDocument(True))
                 End If
             ElseIf item.ReferenceDocumentFileId > 0 Then
                 ' The branch is chosen by ReferenceDocumentFileId, but the rights are read for the

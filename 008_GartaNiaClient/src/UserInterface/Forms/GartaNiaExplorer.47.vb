@@ -135,7 +135,7 @@ Friend Sub CheckRibbonButtons(sender As Object, OUitem As OUItem, node As Node, 
             If theSelectedOUItems IsNot Nothing AndAlso theSelectedOUItems.Count > 0 Then
                 RefreshUserDefinedMenuOrgRibbonBar(theSelectedOUItems(0))
             Else
-                RefreshUserDefinedMenuOrgRibbonBar(Nothing)
+                RefreshUserDefinedMenuOrgRibbonBar(CType(Nothing, NodeBase))
             End If
 
             ' Fallback order: MRU documents, then MRU files, then search results. A later source

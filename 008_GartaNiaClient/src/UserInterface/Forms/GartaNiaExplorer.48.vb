@@ -36,7 +36,7 @@ Namespace UserInterface.Forms
         Public Shared Function AddWebLocatorWithClientShortcutInEmail() As Boolean
             ' The setting must hold a DropDownValueNew, or the cast throws. The result is True
             ' only for that one drop-down value.
-            Return CType(GartaNia.Fundamentals.Model.Settings.AllSettings(Setting.SettingEnum.ADD_WEB_LOCATOR_WITH_CLIENT_SHORTCUT_IN_EMAIL).Value, Setting.DropDownValueNew).Value = 10017
+            Return CType(GartaNia.Fundamentals.Model.Settings.AllSettings(Setting.SettingEnum.ADD_WEB_LOCATOR_WITH_CLIENT_SHORTCUT_IN_EMAIL).Value, Setting.DropDownValueNew).Value(Setting.TypeSetting.UserSetting) = 10017
         End Function
 
 #Region "Permissions"

@@ -266,9 +266,9 @@ Namespace UserInterface.Forms
                 If nodeBase.NodeType = NodeType.DocumentType OrElse nodeBase.NodeType = NodeType.DeregistrationTemplate Then
                     nodeType = NodeType.DocumentType
 
-                    If TypeOf nodeBase Is Fundamentals.Model.File Then
-                        Dim file As Fundamentals.Model.File
-                        file = TryCast(nodeBase, Fundamentals.Model.File)
+                    If TypeOf nodeBase Is Fundamentals.Model.Nodes.File Then
+                        Dim file As Fundamentals.Model.Nodes.File
+                        file = TryCast(nodeBase, Fundamentals.Model.Nodes.File)
                         If file IsNot Nothing Then
                             typeId = file.FileTypeId
                         End If
@@ -276,9 +276,9 @@ Namespace UserInterface.Forms
                 ElseIf nodeBase.NodeType = NodeType.Document OrElse nodeBase.NodeType = NodeType.Form Then
                     nodeType = NodeType.Document
 
-                    If TypeOf nodeBase Is Fundamentals.Model.Document Then
-                        Dim document As Fundamentals.Model.Document
-                        document = TryCast(nodeBase, Fundamentals.Model.Document)
+                    If TypeOf nodeBase Is Fundamentals.Model.Nodes.Document Then
+                        Dim document As Fundamentals.Model.Nodes.Document
+                        document = TryCast(nodeBase, Fundamentals.Model.Nodes.Document)
                         If document IsNot Nothing Then
                             typeId = document.DocumentTypeId
                         End If
@@ -426,7 +426,7 @@ Namespace UserInterface.Forms
                     userDefinedMenu = UserDefinedMenuCache.GetUserDefinedContextMenu(My.MyApplication.Provider, typeId, nodeType, UserDefinedMenuStyle.ButtonItem, typeId)
                 Catch
                     Try
-                        Using provider As WebService.Provider = My.MyApplication.Provider.Clone
+                        Using provider As Fundamentals.Model.Providers.WebService.Provider = My.MyApplication.Provider.Clone
                             userDefinedMenu = UserDefinedMenuCache.GetUserDefinedContextMenu(provider, typeId, nodeType, UserDefinedMenuStyle.ButtonItem, typeId)
                         End Using
                     Catch

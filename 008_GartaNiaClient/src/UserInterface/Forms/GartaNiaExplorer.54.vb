@@ -553,7 +553,7 @@ Namespace UserInterface.Forms
 
 
         Private Sub SetHeaderOfGartaNiaExplorer()
-            Dim sv As SettingValue = GartaNia.Fundamentals.Model.Settings.AllSettings(Setting.SettingEnum.SettingsField9)
+            Dim sv As GartaNia.Fundamentals.Model.Setting.Setting = GartaNia.Fundamentals.Model.Settings.AllSettings(SettingEnum.SettingsField9)
             Dim generalProjectSetting As StringValue = TryCast(sv.Value, StringValue)
             Dim projectSettingsValue As String = String.Empty
             If generalProjectSetting IsNot Nothing Then

@@ -32,7 +32,7 @@ Partial Public Class GartaNiaExplorer
         ' The first three characters of the title are cut off. If the returned name is shorter
         ' than three characters, Substring throws ArgumentOutOfRangeException, and no label after
         ' this line gets set.
-        Me.Text = Functions.ApplicationNames.GetFormTitleApplicationNameWithCustomerName(My.MyApplication.Provider).Substring(3)
+        Me.Text = Fundamentals.Functions.ApplicationNames.GetFormTitleApplicationNameWithCustomerName(My.MyApplication.Provider).Substring(3)
         ' Task panel labels are rendered before the main ribbon texts. Anything set later in this
         ' method takes precedence over what this call assigns to the same control.
         TaskRibbonPanelLabelRender()
@@ -503,7 +503,7 @@ Partial Public Class GartaNiaExplorer
         ' Danish users get the Danish knowledge-base address in CommandParameter; every other
         ' language falls back to the same non-Danish address. A language added later needs a
         ' branch here to get its own address.
-        If Client.Common.MyApplication.Provider.CurrentUser.Language = Language.Danish Then
+        If Client.Common.MyApplication.Provider.CurrentUser.Language = Languages.Danish Then
             GoToManualsButtonItem.CommandParameter = "https://manuals.example/knowledgebase-dk"
         Else
             GoToManualsButtonItem.CommandParameter = "https://manuals.example/knowledgebase-uk"
@@ -539,7 +539,7 @@ Partial Public Class GartaNiaExplorer
         ' administrator login method is Windows login. AndAlso skips the settings lookup for
         ' non-admins. For admins, the setting's Value must be a DropDownValueNew, or CType throws
         ' InvalidCastException.
-        If (Common.MyApplication.Provider.CurrentUser.UserType = UserType.Admin) AndAlso (CType(GartaNia.Fundamentals.Model.Settings.AllSettings(SettingEnum.AdministratorLoginMethod).Value, DropDownValueNew).Value = CInt(PlatformLoginMethodTypes.Windows_login)) Then
+        If (Common.MyApplication.Provider.CurrentUser.UserType = UserType.Admin) AndAlso (CType(GartaNia.Fundamentals.Model.Settings.AllSettings(SettingEnum.AdministratorLoginMethod).Value, DropDownValueNew).Value(TypeSetting.Standard) = CInt(PlatformLoginMethodTypes.Windows_login)) Then
             ' The entry is removed together with its separator container, so the user menu is not
             ' left with a separator between nothing. Removal lasts for the life of the menu.
             ' Calling this method again does not restore the entry, even if the condition changes.

@@ -104,7 +104,7 @@ Namespace UserInterface.Forms
                         deletedDate = documentItem.DeletedDate_LocalTime.ToLongDateString & " " & documentItem.DeletedDate_LocalTime.ToString("HH:mm")
 
                         Dim parms As String() = New String() {GetLabel("@General_Document").ToLower, documentItem.Title, deletedBy, deletedDate}
-                        MyApplication.MsgBoxCustom(GetLabel("@general_documentdeteletedbyuser", parms), GetLabel("@documentaction_documentwasdeleted"), "", "", "", AlertNotificationPanelEx)
+                        MyApplication.MsgBoxCustom(GetLabel("@general_documentdeteletedbyuser", parms), GetLabel("@documentaction_documentwasdeleted"), "", "", "", AlertNotificationPanelEx.Handle)
 
                         Return False
                     End If

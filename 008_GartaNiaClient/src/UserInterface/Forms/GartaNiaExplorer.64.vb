@@ -541,7 +541,7 @@ Namespace UserInterface.Forms
                 StartNetviewerButtonItem.Enabled = False
             End If
 
-            With Common.MyApplication
+            With My.Application
                 .ExplorerManager.TreeViewIndentSynchronizeWithSettings()
                 If OUTree IsNot Nothing Then
                     ' The tree is only re-indented when its indent differs from the synchronised

@@ -306,8 +306,8 @@ Namespace UserInterface.Forms
 
         Dim dropNode As NodeBase
         If treeNode IsNot Nothing Then
-            If TypeOf (treeNode.Tag) Is Fundamentals.Model.File Then
-                dropNode = DirectCast(treeNode.Tag, Fundamentals.Model.File)
+            If TypeOf (treeNode.Tag) Is Fundamentals.Model.Nodes.File Then
+                dropNode = DirectCast(treeNode.Tag, Fundamentals.Model.Nodes.File)
             ElseIf TypeOf (treeNode.Tag) Is GartaNia.Fundamentals.Model.Nodes.FileFolder Then
                 dropNode = DirectCast(treeNode.Tag, GartaNia.Fundamentals.Model.Nodes.FileFolder)
             End If

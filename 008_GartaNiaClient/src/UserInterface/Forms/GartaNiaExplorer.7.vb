@@ -36,7 +36,7 @@ Partial Public Class GartaNiaExplorer
             provider = Nothing
 
             If (active_alerts IsNot Nothing) Then
-                For Each alert In active_alerts
+                For Each alert As Global.GartaNia.Fundamentals.Model.Alert.Alert In active_alerts
                     If (alert.ChildItemsCount > 0) Then
                         ' Alerts with children collapse into one group item. It keeps the count
                         ' and the first child's id, which is what a click on the group locates.

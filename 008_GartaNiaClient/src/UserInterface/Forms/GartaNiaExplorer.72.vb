@@ -130,7 +130,7 @@ Namespace UserInterface.Forms
                         If OUTree.IsDailyMailNodeSelected Then
                             RefreshDailyMailGrid()
                             Dim pathList As GartaNiaObjectList(Of PathElement) = Nothing
-                            Dim DeletedItemFound As Boolean = LocateGridItem(document.Id, NodeType.Document, pathList, False, Nothing)
+                            LocateGridItem(document.Id, NodeType.Document, pathList, False, Nothing)
                         Else
                             If Common.MyApplication.ExplorerManager.OUTreeExplorer IsNot Nothing Then
                                 ' A deleted document is removed from the grid, because refreshing

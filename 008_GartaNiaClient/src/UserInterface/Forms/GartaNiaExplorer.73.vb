@@ -269,7 +269,7 @@ Namespace UserInterface.Forms
 			' Parent permission is only considered for Case items, and only when the
 			' inherit-from-case setting holds that drop-down value.
 			If document.Type = Fundamentals.Enums.NodeType.Case Then
-				parentHasPermission = CType(Fundamentals.Model.Settings.AllSettings(Fundamentals.Model.Setting.SettingEnum.DocumentPermissionInheritFromCase).Value, Fundamentals.Model.Setting.DropDownValueNew).Value = 10017
+				parentHasPermission = CType(Fundamentals.Model.Settings.AllSettings(Fundamentals.Model.Setting.SettingEnum.DocumentPermissionInheritFromCase).Value, Fundamentals.Model.Setting.DropDownValueNew).Value(Fundamentals.Model.Setting.TypeSetting.Standard) = 10017
 			End If
 
 			' Linked documents cannot be checked out or edited, so those two actions fall back to

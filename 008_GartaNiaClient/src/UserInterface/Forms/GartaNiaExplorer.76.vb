@@ -601,13 +601,13 @@ Namespace UserInterface.Forms
             HidePreviewForm()
             ' Log forms open modeless and are not tracked through FormClosedHandler, so each click
             ' opens another window.
-            Dim logForm As New Log.Log
+            Dim logForm As New Logs.Log
             logForm.Show()
         End Sub
 
         Private Sub PermissionLogButtonItem_Click() Handles AdministrationPanel.PermissionLogButtonItemClick
             HidePreviewForm()
-            Dim permissionLogForm As New Log.PermissionLog
+            Dim permissionLogForm As New Logs.PermissionLog
             permissionLogForm.Show()
         End Sub
 
@@ -621,7 +621,7 @@ Namespace UserInterface.Forms
 
         Private Sub SearchLogButtonItem_Click() Handles AdministrationPanel.SearchLogButtonClick
             HidePreviewForm()
-            Dim searchLogForm As New Log.SearchLog
+            Dim searchLogForm As New Logs.SearchLog
             searchLogForm.Show()
         End Sub
 

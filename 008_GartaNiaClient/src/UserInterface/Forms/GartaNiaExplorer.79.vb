@@ -360,8 +360,8 @@ Partial Public Class GartaNiaExplorer
         actionBase.ParentType = node.ParentNodeType
         If TypeOf node Is Fundamentals.Model.Nodes.File Then
             actionBase.HasShortcut = (DirectCast(node, Fundamentals.Model.Nodes.File).HasShortcut)
-        ElseIf TypeOf node Is Fundamentals.Model.Document Then
-            actionBase.HasShortcut = (DirectCast(node, Fundamentals.Model.Document).HasShortcut)
+        ElseIf TypeOf node Is Fundamentals.Model.Nodes.Document Then
+            actionBase.HasShortcut = (DirectCast(node, Fundamentals.Model.Nodes.Document).HasShortcut)
         End If
         Return actionBase
     End Function
@@ -561,7 +561,7 @@ Partial Public Class GartaNiaExplorer
     ''' </summary>
     Private Sub RefreshWorkFlowForms()
         If Not _IsFormListLoaded Then
-            Dim forms As GartaNiaObjectList(Of MetaForms.Form) = MetaForms.Form.LoadByTypeWithTitle(My.Application.Provider, Designer.FormType.WorkflowFormTrigger, MetaForms.Form.SortType.Title)
+            Dim forms As GartaNiaObjectList(Of MetaForms.Form) = MetaForms.Form.LoadByTypeWithTitle(My.Application.Provider, Fundamentals.Enums.Designer.FormType.WorkflowFormTrigger, MetaForms.Form.SortType.Title)
             NewWorkflowFormButtonItem.SubItems.Clear()
             If forms IsNot Nothing Then
                 For Each form As MetaForms.Form In forms

@@ -347,7 +347,7 @@ Partial Public Class GartaNiaExplorer
 
       If lastApplicationExit Then
         clipboardCount = OrganizationItem.LoadByParent(My.MyApplication.Provider,
-                                CInt(ContentTypes.Clipboard),
+                                CInt(Fundamentals.Enums.VirtualNodeType.Clipboard),
                                 NodeType.ClipboardFolder,
                                 0,
                                 0,

@@ -170,9 +170,9 @@ Partial Public Class GartaNiaExplorer
     End Sub
 
     Public Sub EntraIDLogout()
-        ' The stored credential is deleted only when the interaction setting is Yes_Manual. Other
+        ' The stored credential is deleted only when the interaction setting is Yes. Other
         ' values leave it in place.
-        If CStsDropDown(GartaNia.Fundamentals.Model.Settings.AllSettings(Setting.SettingEnum.stInteractionWithMicrosoftEntraID).Value).Value = Setting.DropDownValueNew.Yes_Manual Then
+        If CType(GartaNia.Fundamentals.Model.Settings.AllSettings(Fundamentals.Model.Setting.SettingEnum.stInteractionWithMicrosoftEntraID).Value, Fundamentals.Model.Setting.DropDownValueNew)(Fundamentals.Model.Setting.TypeSetting.Standard) = Fundamentals.Model.Setting.SettingDropDownItemNew.Yes Then
             CredentialManagerAPI.DeleteCredential(LoginForm.MSLoginOSAccStorageKey)
         End If
     End Sub
@@ -191,7 +191,7 @@ Partial Public Class GartaNiaExplorer
             My.MyApplication.SurveyFormCloseAtLogout()
 
             'logout
-            Fundamentals.Model.Log.LogEntry.Log(MyApplication.Provider, 0, TableId.User, MyApplication.Provider.UserId, Fundamentals.Model.Log.LogEntry.ActionType.CloseApplication)
+            Fundamentals.Model.Log.LogEntry.Log(MyApplication.Provider, 0, TableId.User, MyApplication.Provider.UserId, Fundamentals.Model.Log.LogEntry.ActionType.LoggedOut)
             UpdateApplicationUserPreferencesOnResize()
             PerformCloseActions()
             My.MyApplication.InstancesCount = 0
@@ -249,7 +249,7 @@ Partial Public Class GartaNiaExplorer
         ' offers to add one.
         If MyApplication.Provider.CurrentUser.UserId = -1 Then 'Admin user
             Return False
-        ElseIf LinkedPicture.GetThumbImage(MyApplication.Provider, TableId.User, MyApplication.Provider.UserId) IsNot Nothing Then
+        ElseIf Fundamentals.Model.LinkedPicture.GetThumbImage(MyApplication.Provider, TableId.User, MyApplication.Provider.UserId) IsNot Nothing Then
             Return True
         Else
             Return False

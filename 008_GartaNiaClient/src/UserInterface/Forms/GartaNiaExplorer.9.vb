@@ -314,7 +314,7 @@ Partial Public Class GartaNiaExplorer
 
                     Me.DocumentFromTemplateButton.Shortcuts.Clear()
 
-                    For Each Document As Fundamentals.Model.Document In selectedFileObject.FileType.RelatedTemplates
+                    For Each Document As Fundamentals.Model.Document In selectedFileObject.FileType.RelatedTemplates(True)
 
                         Dim newButtonItem As New DevComponents.DotNetBar.ButtonItem
                         newButtonItem.Image = Client.Images.GetBitmap(Document.Image, Document.Extension)
@@ -348,7 +348,7 @@ Partial Public Class GartaNiaExplorer
 
                     Me.DocumentRegistrationButtonItem.Shortcuts.Clear()
 
-                    For Each DocumentType As Fundamentals.Model.DocumentType In selectedFileObject.FileType.RelatedDocumentRegistrationTypes
+                    For Each DocumentType As Fundamentals.Model.DocumentType In selectedFileObject.FileType.RelatedDocumentRegistrationTypes(True)
 
                         Dim newButtonItem As New DevComponents.DotNetBar.ButtonItem
                         newButtonItem.Image = My.Resources.Resources.Document_32x32

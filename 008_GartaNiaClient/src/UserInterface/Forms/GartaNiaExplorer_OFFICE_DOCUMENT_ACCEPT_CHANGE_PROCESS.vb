@@ -456,7 +456,7 @@ Partial Public Class GartaNiaExplorer
             selectedFileFolder = Fundamentals.Model.Nodes.FileFolder.Create(fileFolderDb)
             Me.OUTree.SelectedNode = Me.OUTree.AddNodeUnderDnoObjectWithoutParentRootNode(selectedFileFolder)
             ' The explorer is created on demand here, so the added folder shows in the grid.
-            If Me.OUTreeExplorer Is Nothing Then CreateOuTreeExplorer(Me.OUTree.GetDnoObjectWithoutParentRootNode())
+            If Me.OUTreeExplorer Is Nothing Then CreateOuTreeExplorer(Me.OUTree.GetDnoObjectWithoutParentRootNode(), Nothing)
             If Not Me.OUTreeExplorer Is Nothing Then
                 Me.OUTreeExplorer.AddDnoObjectWithoutParentRoot(fileFolderDb)
                 Me.OUTreeExplorer.RefreshGrid()

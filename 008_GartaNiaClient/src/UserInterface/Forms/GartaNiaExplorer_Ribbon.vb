@@ -122,7 +122,7 @@ Namespace UserInterface.Forms
         Private Sub ShowRibbonPanels(ByVal currentTreeType As TreeItemtype, ByVal currentTypeNode As ContactTypeTreeView.CurrentTypeNode)
             ' The permissions button appears only when the list filter setting is
             ' AddressbookAdvanced.
-            Dim AddressBookAdvanceEnabled As Boolean = CType(GartaNia.Fundamentals.Model.Settings.AllSettings(Setting.SettingEnum.Filterable_Lists).Value, Setting.DropDownValueNew).Value = Setting.Lists.AddressbookAdvanced
+            Dim AddressBookAdvanceEnabled As Boolean = CType(GartaNia.Fundamentals.Model.Settings.AllSettings(Setting.SettingEnum.Filterable_Lists).Value, Setting.DropDownValueNew).Value(Setting.TypeSetting.Standard) = Setting.Lists.AddressbookAdvanced
             ABAddressBookPermissionsButtonItem.Visible = AddressBookAdvanceEnabled
             OpenVCardButtonItem.Visible = currentTreeType = TreeItemtype.Contact AndAlso GartaNia.Fundamentals.Model.Email.Email.AdvancedOutlookFeaturesEnabled
             ' These early exits skip the visibility reset and ribbon recalculation when the panel

@@ -74,7 +74,7 @@ Partial Public Class GartaNiaExplorer
                 Me.UserDefinedMenuABRibbonBar.Visible = True
                 Me.UserDefinedMenuABRibbonBar.Enabled = True
                 Me.UserDefinedMenuABButtonItem.Text = _menu.DisplayTitle
-                Me.UserDefinedMenuABButtonItem.Image = Images.GetBitmap(Images.Additional_icon1, ImageResolution.Size16X16)
+                Me.UserDefinedMenuABButtonItem.Image = Images.GetBitmap(Fundamentals.Enums.Images.Additional_icon1, ImageResolution.Size16X16)
                 Me.UserDefinedOrgButtonItem.Tag = _menu.MenuId
                 ' The sub-items are rebuilt below with their shortcuts, so the shortcut helper at
                 ' the end must not run again for this menu.
@@ -279,16 +279,16 @@ Partial Public Class GartaNiaExplorer
                 ABEnableDisableContactButtonItem.Enabled = HasPermission
 
                 Dim Text As String
-                Dim img As Images
+                Dim img As Fundamentals.Enums.Images
                 ' Text and image change only when the label differs, and that also flags the
                 ' ribbon panel for recalculation.
                 If CurrentType = SelectedContactsType.OnlyContactsEnabled AndAlso ABEnableDisableContactButtonItem.Text <> GetLabel("@general_enable") Then
                     Me.NeedRecalcRibbonPanel = True
-                    img = Images.enable
+                    img = Fundamentals.Enums.Images.enable
                     Text = GetLabel("@general_enable")
                 ElseIf CurrentType = SelectedContactsType.OnlyContactsDisabled AndAlso ABEnableDisableContactButtonItem.Text <> GetLabel("@general_disable") Then
                     Me.NeedRecalcRibbonPanel = True
-                    img = Images.disable
+                    img = Fundamentals.Enums.Images.disable
                     Text = GetLabel("@general_disable")
                 End If
                 If Me.NeedRecalcRibbonPanel Then

@@ -13,5 +13,6 @@ Public Enum NodeType
 
 	FtpRoot
 	FtpList
+	Root
 End Enum
 End Namespace

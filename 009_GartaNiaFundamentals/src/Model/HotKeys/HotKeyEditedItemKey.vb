@@ -1,7 +1,7 @@
 Imports GartaNia.Fundamentals.Enums
 
 Namespace Model.HotKeys
-Public Structure HotKeyEditedItemKey : Implements ICloneable
+Partial Public Structure HotKeyEditedItemKey : Implements ICloneable
     ''' <summary>
     ''' Shared sentinel key: Unknown action, Unknown node type and record -1.
     ''' </summary>

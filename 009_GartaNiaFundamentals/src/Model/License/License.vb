@@ -5,7 +5,7 @@ Imports System.Drawing
 Imports System.Xml
 
 Namespace Model.License
-Public Class License
+Partial Public Class License
 #Region "Constants"
 
   'Получаем максимальное количество пользователей, которое можно завести, если это система на платформе SQL Express

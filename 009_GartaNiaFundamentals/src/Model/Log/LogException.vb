@@ -17,7 +17,7 @@ Namespace Model.Log
     ''' gather machine details and save it through the provider. The public Log* methods swallow
     ''' their own failures, so logging never throws to the caller.
     ''' </summary>
-    Public Class LogException
+    Partial Public Class LogException
         Inherits GartaNiaObject
 
         ''' <summary>

@@ -4,7 +4,7 @@ Namespace Model.Nodes
 ''' A user group node. Its image, local and external flags and XML all derive from GroupType and
 ''' SynchronizeSource.
 ''' </summary>
-Public Class GroupNode
+Partial Public Class GroupNode
     Inherits NodeBase
 
 #Region "Constuctors"

@@ -11,7 +11,7 @@ Namespace Model.Nodes
 
 #Disable Warning MF029 ' one providered class
     <System.Diagnostics.DebuggerDisplay("Name-{Name}; Id-{Id}; NodeType-{NodeType}; Parent-{Parent}; ParentNodeType-{ParentNodeType}; IsShortcut-{IsShortcut}")>
-    Public MustInherit Class NodeBase
+    Partial Public MustInherit Class NodeBase
 #Enable Warning MF029 ' one providered class
         Inherits GartaNiaObject
         Implements IComparable, ICloneable

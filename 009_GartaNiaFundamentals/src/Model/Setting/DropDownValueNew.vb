@@ -10,7 +10,7 @@ Namespace Model.Setting
 ''' items. The item's number is stored as text at user and admin level. This type also supplies the
 ''' per-setting default item and the list of items each such setting offers.
 ''' </summary>
-Public Class DropDownValueNew
+Partial Public Class DropDownValueNew
     Inherits Value
 
     ''' <summary>

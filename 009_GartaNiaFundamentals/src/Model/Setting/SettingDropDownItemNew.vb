@@ -370,5 +370,7 @@ Namespace Model.Setting
         NotEmptyClipboardYes = 10402
         NotEmptyClipboardNo = 10403
         NotEmptyClipboardNever = 10404
+        ShowExplorerToFile = 10405
+        ShowPropertyFile = 10406
     End Enum
 End Namespace

@@ -649,12 +649,28 @@ Partial Public Class Values
                      SettingEnum.DNWE_Maintenance_Message,
                      SettingEnum.DNWE_Maintenance_Title
                     Return SettingValueType.StringValue
-                ' The drop-down settings the Outlook e-mail import reads; each of its readers takes the
+                ' The drop-down settings the Outlook e-mail import and its wizard read; each reader takes the
                 ' value as a DropDownValueNew.
                 Case SettingEnum.OutlookExtensionMainMessage, SettingEnum.OutlookEmailAddress, SettingEnum.UniqueDocumentTitles,
                      SettingEnum.CheckPDFPassword, SettingEnum.AutoCopySelectedPartsForEmailMessages, SettingEnum.EnableDocumentTagging,
-                     SettingEnum.CreatedLocalTime, SettingEnum.LastEditedLocalTime, SettingEnum.PublishedLocalTime
+                     SettingEnum.CreatedLocalTime, SettingEnum.LastEditedLocalTime, SettingEnum.PublishedLocalTime,
+                     SettingEnum.ForceEMailAttachmentsToBeArchivedSeparately, SettingEnum.EnableDocumentDirections,
+                     SettingEnum.UpdateDocuments_NewVersionProcessingMode_OL, SettingEnum.OfficeIntegration_OutlookArchiveSelectItemsByCTRL,
+                     SettingEnum.Outlook_AllowShortcutsWhenMultipleImport, SettingEnum.UseSelectedFileAsLocationForArchiving,
+                     SettingEnum.OfficeIntegration_OutlookArchiveSelectLastUsedFolder, SettingEnum.MaintainNamedPermissions
                     Return SettingValueType.DropDownValueNew
+                ' The e-mail import wizard's default document types (read as whole numbers) and the
+                ' user's own addresses (read as text).
+                Case SettingEnum.DefaultEMailDocumentType, SettingEnum.DefaultEMailAttachmentDocumentType, SettingEnum.DefaultDailyMailAttachmentDocumentType
+                    Return SettingValueType.IntegerValue
+                Case SettingEnum.AllEmailAddressesOfCurrentUser
+                    Return SettingValueType.StringValue
+                ' The Office add-in reads these at logon: whether Word shows its advanced panels (a
+                ' drop-down, Yes 10017 / No 10018) and the icons' last edit (a date number, as text).
+                Case SettingEnum.BoolShowAdvancedDetailsWhenCheckInDocument
+                    Return SettingValueType.DropDownValueNew
+                Case SettingEnum.IconLastEditedDate
+                    Return SettingValueType.StringValue
                 ' Defined settings that appear in no Case end here. IsSettingMandatory treats
                 ' Unknown as mandatory, so an enum member that is never added to this list becomes
                 ' mandatory by default.

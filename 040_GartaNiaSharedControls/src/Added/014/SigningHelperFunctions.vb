@@ -2,7 +2,7 @@
 ' the signing types in use, the signature placeholder picture and the form of signer role types.
 ' Written from their callers, only the members they use.
 Namespace Global.GartaNia.SigningHelperFunctions
-    Public NotInheritable Class SignigFunctions
+    Partial Public NotInheritable Class SignigFunctions
         Private Sub New()
         End Sub
 
@@ -59,7 +59,7 @@ Namespace Global.GartaNia.SigningHelperFunctions
     End Class
 
     ''' <summary>The signer role types window: lists the role types and adds new ones.</summary>
-    Public NotInheritable Class SigningHelper
+    Partial Public NotInheritable Class SigningHelper
         Private Sub New()
         End Sub
 

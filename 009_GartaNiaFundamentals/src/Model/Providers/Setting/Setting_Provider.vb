@@ -5,7 +5,7 @@ Namespace Model.Providers.Setting
 
 #Region "Value"
 
-   Public MustInherit Class Value
+   Partial Public MustInherit Class Value
       Inherits ProviderBase(Of Model.Setting.Value)
 
       Public Sub New(ByVal provider As Provider)

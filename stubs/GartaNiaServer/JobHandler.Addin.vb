@@ -1,0 +1,75 @@
+' Stands in for the jobs of the GartaNia application server that the Office add-in (014 + 015)
+' sends: the login form loads the user of the account it was given (User_LoadByAccount with account
+' and domain), and once logged on the add-in loads the documents checked out to the user (each with
+' the path of its copy on the client, to find which one Word or Excel is editing), a configuration
+' of the server by its type, the automatic file creations of the integrations and the signers'
+' role types (the signing pane). All from the
+' data file: what was stored is what is loaded.
+Partial Public Class JobHandler
+
+    ''' <summary>
+    ''' The add-in's jobs of RunJob's Select.
+    ''' </summary>
+    Private Function RunAddinJob(ByVal name As String, ByVal p As Dictionary(Of String, String), ByVal caller As CallContext) As String
+        Select Case name
+            Case "LoadCheckedOutDocuments"
+                Return ListAnswer(CheckedOutDocuments(CallerUserId(caller), P_(p, "loadTemplatesOnCheckOut") = "1", CInt(P_(p, "numberOfDocuments"))))
+            Case "WebService_Configuration_LoadConfigurationByType"
+                Return ObjectAnswer(_Data.Records("Configuration").FirstOrDefault(Function(c) CStr(c.Attribute("type")) = P_(p, "type")))
+            Case "IntegrationAutomaticFileCreationLoadAll"
+                Return ListAnswer(_Data.Records("IntegrationAutomaticFileCreation"))
+            Case "JobSignerRoleTypeLoadAll"
+                Return ListAnswer(_Data.Records("SignerRoleType"))
+        End Select
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' The user of account and domain; a user kept without a domain is found from any domain, as
+    ''' at the password check (DataStore.FindUserByPassword). Nothing when no user has that account.
+    ''' </summary>
+    Private Function FindUserByAccountAndDomain(ByVal account As String, ByVal domain As String) As XElement
+        Dim user As XElement = _Data.FindUser("account", account)
+        If user Is Nothing Then Return Nothing
+        Dim userDomain As String = If(CStr(user.Attribute("domain")), "")
+        If Not String.IsNullOrEmpty(domain) AndAlso userDomain <> "" AndAlso Not String.Equals(userDomain, domain, StringComparison.OrdinalIgnoreCase) Then Return Nothing
+        Return user
+    End Function
+
+    ''' <summary>
+    ''' The documents of the tree checked out to the user (checkedoutto), as most-recently-used
+    ''' document items with the path of the checked-out copy (checkOutPath); templates (document type
+    ''' Template, 2) only when asked for; numberOfDocuments below 1 gives all.
+    ''' </summary>
+    Private Function CheckedOutDocuments(ByVal userId As String, ByVal withTemplates As Boolean, ByVal numberOfDocuments As Integer) As IEnumerable(Of XElement)
+        Const DOCUMENTTYPE_TEMPLATE As String = "2"
+        Dim documents = _Data.Nodes.Where(Function(n) CStr(n.Attribute("nodeType")) = NODETYPE_DOCUMENT.ToString() AndAlso CStr(n.Attribute("checkedoutto")) = userId AndAlso
+                                              (withTemplates OrElse CStr(n.Attribute("documentTypeId")) <> DOCUMENTTYPE_TEMPLATE))
+        If numberOfDocuments > 0 Then documents = documents.Take(numberOfDocuments)
+        Return documents.Select(Function(n) MostRecentlyUsedDocument(n, userId)).ToList()
+    End Function
+
+    Private Function MostRecentlyUsedDocument(ByVal node As XElement, ByVal userId As String) As XElement
+        Const MRU_DOCUMENT As Integer = 1
+        Dim attribute = Function(name As String, fallback As String) If(CStr(node.Attribute(name)), fallback)
+        Dim record As XElement = _Data.FindRecord("Document", "id", CStr(node.Attribute("id")))
+        Dim created As String = If(record IsNot Nothing, If(CStr(record.Attribute("created")), Nothing), Nothing)
+        Dim lastEdited As String = If(record IsNot Nothing, If(CStr(record.Attribute("lastEdited")), Nothing), Nothing)
+        Return New XElement("MostRecentlyUsedDocument",
+                            New XAttribute("mostRecentlyUsedType", MRU_DOCUMENT), New XAttribute("recordId", node.Attribute("id").Value),
+                            New XAttribute("displayName", attribute("name", "")), New XAttribute("title", attribute("name", "")),
+                            New XAttribute("lastUsed", attribute("checkOutDate", "2026-01-01 00:00:00Z")), New XAttribute("timesUsed", 1),
+                            New XAttribute("parentId", attribute("parent", "0")), New XAttribute("parentType", attribute("parentNodeType", "0")),
+                            New XAttribute("isOffline", attribute("isOffline", "0")), New XAttribute("offlineState", attribute("offlineState", "0")),
+                            New XAttribute("typeName", ""), New XAttribute("typeId", attribute("documentTypeId", "0")),
+                            New XAttribute("documentType", attribute("documentTypeId", "0")), New XAttribute("fileId", attribute("FileID", "0")),
+                            New XAttribute("fileSize", attribute("fileSize", "0")), New XAttribute("Number", ""),
+                            New XAttribute("extension", attribute("extension", "")), New XAttribute("majorVersion", attribute("majorVersion", "1")),
+                            New XAttribute("minorVersion", attribute("minorVersion", "0")),
+                            New XAttribute("created", If(created, attribute("checkOutDate", "2026-01-01 00:00:00Z"))),
+                            New XAttribute("lastEdited", If(lastEdited, attribute("checkOutDate", "2026-01-01 00:00:00Z"))),
+                            New XAttribute("checkedOutToUserId", userId), New XAttribute("checkOutPath", attribute("checkOutPath", "")),
+                            New XAttribute("checkOutDate", attribute("checkOutDate", "2026-01-01 00:00:00Z")), New XAttribute("pathToThumbnail", ""))
+    End Function
+
+End Class
