@@ -128,15 +128,18 @@ Namespace UserInterface.OU
         End Function
 
         ''' <summary>
-        ''' The agenda item of the row, loaded the first time it is asked for.
+        ''' The agenda item of the row, loaded the first time it is asked for (or set by a caller that has it).
         ''' </summary>
-        Public ReadOnly Property AgendaItem As Global.GartaNia.Fundamentals.Model.Agenda.AgendaItem
+        Public Property AgendaItem As Global.GartaNia.Fundamentals.Model.Agenda.AgendaItem
             Get
                 If _AgendaItem Is Nothing AndAlso AgendaItemId > 0 Then
                     _AgendaItem = Global.GartaNia.Fundamentals.Model.Agenda.AgendaItem.LoadById(Provider, AgendaItemId)
                 End If
                 Return _AgendaItem
             End Get
+            Set(value As Global.GartaNia.Fundamentals.Model.Agenda.AgendaItem)
+                _AgendaItem = value
+            End Set
         End Property
 
         ''' <summary>

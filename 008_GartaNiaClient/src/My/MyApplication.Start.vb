@@ -73,7 +73,8 @@ Namespace My
                 CreateOnlineProvider()
             End If
             Dim exceptionText As String = String.Empty
-            Return Provider.CheckWebServer(exceptionText) = Fundamentals.Model.Providers.WebService.Provider.CheckWebServerResult.Available
+            If Provider.CheckWebServer(exceptionText) <> Fundamentals.Model.Providers.WebService.Provider.CheckWebServerResult.Available Then Return False
+            Return Provider.CurrentUser IsNot Nothing
         End Function
 
         ''' <summary>
@@ -88,6 +89,9 @@ Namespace My
                 GartaNia.Client.SplashScreen.DoHideSplashScreen()
             End If
             IsLoginFormShown = True
+            ' Until a user has logged on there is no shared provider: the login form's provider sends
+            ' its own account and password (a shared one would send its credentials instead).
+            Fundamentals.Model.Provider.SharedOnlineProvider = Nothing
             Dim login As New LoginForm(False, LastUsedLoginInfo)
             Dim result As DialogResult = login.ShowDialog()
             IsLoginFormShown = False

@@ -126,7 +126,7 @@ Namespace ActionModel
     End Class
 
     ''' <summary>The address book jobs and the address book permissions of the current user.</summary>
-    Public Class ContactAction
+    Partial Public Class ContactAction
         Inherits ActionBase
 
         ''' <summary>Whether the current user has the address book function on contacts of the contact type.</summary>

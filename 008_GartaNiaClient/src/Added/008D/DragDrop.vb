@@ -81,10 +81,10 @@ Namespace GartaNiaExplorerDragDrop.Outlook
         End Function
 
         Private Function GetFileContents(index As Integer) As IO.MemoryStream
-            ' The n-th file is asked for through the COM data object (lindex); where there is none,
+            ' The n-th file is asked for through the COM data object (lindex, on Windows); elsewhere
             ' the data holds the first file only.
             Dim comData As System.Runtime.InteropServices.ComTypes.IDataObject = TryCast(_Data, System.Runtime.InteropServices.ComTypes.IDataObject)
-            If comData Is Nothing Then
+            If comData Is Nothing OrElse Environment.OSVersion.Platform <> PlatformID.Win32NT Then
                 Return If(index = 0, TryCast(_Data.GetData("FileContents", True), IO.MemoryStream), Nothing)
             End If
             Dim format As New System.Runtime.InteropServices.ComTypes.FORMATETC With {

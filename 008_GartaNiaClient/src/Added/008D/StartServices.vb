@@ -63,6 +63,14 @@ End Class
 Namespace My
     Partial Friend Class MyApplication
         ''' <summary>
+        ''' The custom web server (the one logins with account and password go to): the address the
+        ''' start read from the settings (GartaNiaCustomServer); empty when none is set.
+        ''' </summary>
+        Private Function GetCurrentCustomWebServer() As String
+            Return If(CustomWebServerUrlFromSettings, String.Empty)
+        End Function
+
+        ''' <summary>
         ''' Sends the environment statistics to the licence service, at most once in
         ''' intervalSeconds (the time of the last sending is kept in the user's application data).
         ''' </summary>

@@ -349,9 +349,9 @@ Partial Public Class GartaNiaExplorer
     ''' check always gets a committee object.
     ''' </summary>
     Private Sub CheckAgendaCommitteeButtons(ByVal button As GartaNiaRibbonButton, ByVal committeeNode As AgendaCommitteeNode)
-        Dim committee As Agenda.Committee
+        Dim committee As Global.GartaNia.Fundamentals.Model.Agenda.Committee
         If committeeNode Is Nothing Then
-            committee = Agenda.Committee.Create(MyApplication.Provider)
+            committee = Global.GartaNia.Fundamentals.Model.Agenda.Committee.Create(MyApplication.Provider)
         Else
             committee = committeeNode.ConvertToAgendaCommittee()
         End If

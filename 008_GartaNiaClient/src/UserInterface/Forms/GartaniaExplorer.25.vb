@@ -257,7 +257,7 @@ Namespace UserInterface.Forms
             End If
             Dim lResultAction As ActionBase = New ContactAction
 
-            lResultAction.Job = Jobs.CompanyMerge
+            lResultAction.Job = Job.Contact_CompanyMerge
             ' Only the first selected contact's id is passed to the merge job. The other selected
             ' contacts are not passed on.
             lResultAction.Id = lContactItemList.Item(0).ContactId
@@ -279,11 +279,11 @@ Namespace UserInterface.Forms
                 ' under the selected contact type tree node. This id stays 0 when the explorer is
                 ' missing.
                 If lContactItem Is Nothing OrElse ContactGroupExplorer.ContactTree.Focused Then
-                    .Job = Jobs.ContactAttachBasePerson
+                    .Job = Job.Contact_AttachPerson
                     .ShortcutParentTableId = 25
                     .ShortcutParentContactId = lContactTypeTreeId
                 Else
-                    .Job = Fundamentals.Contact.AttachPerson
+                    .Job = Job.Company_AttachPerson
                     .Id = lContactItem.ContactId
                     .Type = TableIdToNodeType(lContactItem.TableId)
                 End If
@@ -299,7 +299,7 @@ Namespace UserInterface.Forms
 #Region "Menus in the Lotus Notes type AddressBook (ContactButtonItem)"
         Private Sub ABContactViewsButtonItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ABContactViewsButtonItem.Click
             Dim lContactActionModel As ActionBase = New ContactAction
-            lContactActionModel.Job = Fundamentals.Contact.ContactView
+            lContactActionModel.Job = Job.Person_ShowSQLViewList
             If lContactActionModel IsNot Nothing Then
                 Dim lAction As Client.ActionModel.Action = New Client.ActionModel.Action(lContactActionModel)
                 lAction.Execute()
@@ -311,7 +311,7 @@ Namespace UserInterface.Forms
 #Region "Menus in the Lotus Notes type AddressBook (CompanyButtonItem)"
         Private Sub ABCompanyViewsButtonItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ABCompanyViewsButtonItem.Click
             Dim lContactActionModel As ActionBase = New ContactAction
-            lContactActionModel.Job = Fundamentals.Contact.CompanyView
+            lContactActionModel.Job = Job.Company_ShowSQLViewList
             If lContactActionModel IsNot Nothing Then
                 Dim lAction As Client.ActionModel.Action = New Client.ActionModel.Action(lContactActionModel)
                 lAction.Execute()
@@ -354,7 +354,7 @@ Namespace UserInterface.Forms
             lActionBase.Explorer = ContactGroupExplorer
             ' The parent type is always Company, whatever the parent of the moved contact.
             lActionBase.ParentType = Fundamentals.Enums.NodeType.Company
-            lActionBase.Job = Fundamentals.Contact.MoveNode
+            lActionBase.Job = Job.Contact_Move
             If lActionBase IsNot Nothing Then
                 Dim lAction As GartaNia.Client.ActionModel.Action = New Client.ActionModel.Action(lActionBase)
                 lAction.Execute()
@@ -377,13 +377,13 @@ Namespace UserInterface.Forms
             lActionBase.Name = String.Empty
             lActionBase.ParentId = 0
             lActionBase.ParentType = lParentNode.NodeType
-            lActionBase.Job = Fundamentals.Contact.CompanyInsert
+            lActionBase.Job = Job.Company_Create
             Dim lAction As GartaNia.Client.ActionModel.Action = New Client.ActionModel.Action(lActionBase)
             lAction.Execute()
         End Sub
 
         Private Sub ABCreateCompanyFromCVRButtonItem_Click(sender As System.Object, e As System.EventArgs) Handles ABCreateCompanyFromCVRButtonItem.Click
-            Dim CVRCompanyDialogForm As New GartaNia.Client.UserInterface.Company.CVRCompanyPickerDialog
+            Dim CVRCompanyDialogForm As New GartaNia.Client.UserInterface.Contact.CVRCompanyPickerDialog
             If ContactTree.SelectedNode IsNot Nothing Then
                 Dim lParentNode As NodeBase = TryCast(ContactTree.SelectedNode.Tag, NodeBase) 'get the parent node for the current object 
                 If lParentNode IsNot Nothing Then
@@ -428,7 +428,7 @@ Namespace UserInterface.Forms
             ' For a person insert the parent's id goes into ParentId and Id is 0.
             lActionBase.ParentId = lParentNode.Id
             lActionBase.ParentType = lParentNode.NodeType
-            lActionBase.Job = Fundamentals.Contact.PersonInsert
+            lActionBase.Job = Job.Person_Create
             Dim lAction As GartaNia.Client.ActionModel.Action = New Client.ActionModel.Action(lActionBase)
             lAction.Execute()
         End Sub

@@ -36,7 +36,7 @@ Partial Public Class Values
                 Case SettingEnum.Identifier, SettingEnum.WebServiceTimeout, SettingEnum.DecupleWebServiceTimeoutSeconds
                     Return SettingValueType.IntegerValue
                 Case SettingEnum.DNWE_ApplicationTitle, SettingEnum.DNWE_Additional_ApplicationTitle, SettingEnum.DNWE_Disable_Printing_Watermark,
-            SettingEnum.DNWE_Disable_Mailing_Watermark, SettingEnum.Disabled_DocumentMoving_Watermark_Watermark_String
+            SettingEnum.DNWE_Disable_Mailing_Watermark, SettingEnum.Disabled_DocumentMoving_Watermark_Watermark_String, SettingEnum.Setting45_LicenseKey
                     Return SettingValueType.StringValue
                 ' PasswordValue is not exempt in IsSettingMandatory, so every setting listed here
                 ' is mandatory. DNWE_IntegerValue_SAPERION_Password, further down, is the same.
@@ -671,6 +671,10 @@ Partial Public Class Values
                     Return SettingValueType.DropDownValueNew
                 Case SettingEnum.IconLastEditedDate
                     Return SettingValueType.StringValue
+                ' Whether the Outlook add-in keeps the addresses of sent mails as suggested contacts, and
+                ' whether it does so on the calling thread (both read as a BooleanValue).
+                Case SettingEnum.Email_OutlookSuggestedContact, SettingEnum.Email_OutlookSuggestedContactInProcessMainThread
+                    Return SettingValueType.BooleanValue
                 ' Defined settings that appear in no Case end here. IsSettingMandatory treats
                 ' Unknown as mandatory, so an enum member that is never added to this list becomes
                 ' mandatory by default.
