@@ -9,12 +9,16 @@ Imports System.Net
 ' stand-in (stubs/GartaNiaServer) started on a free port of 127.0.0.1. The stand-in's data is a copy in
 ' which the user demo has a password (set with the stand-in's --set-password) and has two documents
 ' checked out to copies in this test's "GartaNia\Checked Out" folder: a phrase template and an ordinary
-' document. The host answers the add-in's login form with demo's account and password (--login).
+' document. The host answers the add-in's login form with demo's account and password (--login). The
+' save of a mail runs with the add-in's single sign-on (its Windows sign-in server set too), as the
+' user the data holds for this process's Windows account.
 Public Class AddinTests
     Implements IDisposable
 
     Private Const SigningButtonId As String = "adxRibbonButton_1aa08408f5784847bae5e234686a6b1a"
     Private Const PhraseLibraryButtonId As String = "adxRibbonButton_50e6c9bbaacc4a4ea47a3e4aa74c22d4"
+    ' The inspector's "Save in GartaNia" (its caption is a label key until the labels are loaded).
+    Private Const SaveButtonId As String = "adxRibbonButton_4c6bbb413bd5467fa77218c92d24fc7a"
     Private Const Account As String = "demo"
     Private Const Password As String = "Addin-Test-1"
 
@@ -57,10 +61,24 @@ Public Class AddinTests
         store.Root.Element("nodes").Add(
             CheckedOutDocument(1003, "Offer template", 1, 653, "dotx", 2, -1, _template),
             CheckedOutDocument(1004, "Lease draft", 100, 3, "docx", 0, 100, _document))
+        ' The user of this process's Windows account (for the single sign-on), with preferences of its own.
+        Dim demo = store.Root.Element("users").Elements("account").Elements("User").Single(Function(u) CStr(u.Attribute("account")) = Account)
+        Dim windowsUser As New XElement(demo)
+        windowsUser.SetAttributeValue("userId", 3)
+        windowsUser.SetAttributeValue("account", Environment.UserName)
+        windowsUser.SetAttributeValue("userName", "Windows User")
+        windowsUser.SetAttributeValue("hasPassword", 0)
+        store.Root.Element("users").Add(New XElement("account", windowsUser))
+        Dim preferences As New XElement(store.Root.Descendants("UserPreferences").First(Function(p) CStr(p.Attribute("userId")) = "1"))
+        preferences.SetAttributeValue("id", 2)
+        preferences.SetAttributeValue("userId", 3)
+        store.Root.Descendants("UserPreferences").First().Parent.Add(preferences)
         store.Save(_data)
 
         _server = New Process With {.StartInfo = New ProcessStartInfo("mono", $"""{serverExe}"" {port} ""{_data}""") With {
             .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True}}
+        ' The stand-in reads a mail filed by a Windows (single sign-on) client from the path the client names.
+        _server.StartInfo.EnvironmentVariables("MONO_IOMAP") = "all"
         AddHandler _server.OutputDataReceived, Sub(sender, e)
                                                    SyncLock _serverOutput
                                                        _serverOutput.AppendLine(e.Data)
@@ -122,17 +140,39 @@ Public Class AddinTests
 
     ' ---- the jobs ----
 
-    ' Save in GartaNia: in its login mode Outlook's add-in logs on only for a document opened from
-    ' GartaNia, so the mail's save starts with no logged-on user; it stops at the runtime's
-    ' ReleaseComObject, which refuses the Outlook stand-in's objects (the add-in's calls written
-    ' fully qualified, which the add-in's own Marshal class does not catch). Nothing reaches the data.
+    ' Save in GartaNia: with the add-in's single sign-on on (the Windows sign-in server set in this
+    ' test's client configuration) it logs on at start as the Windows account of this process, which
+    ' the stand-in's data holds as a user with its own preferences. The host's e-mail answers a mail
+    ' sent from the file "2026-0001 Office lease" (100; its tag in the body) and carries Offer.pdf; the
+    ' button opens the save wizard, which the host takes through with Next and Finish. The mail is
+    ' then a document of that file made by the Windows user, and its attachment a document below it
+    ' holding the bytes the host attached.
     <Fact>
-    Public Sub SavingAMailStopsBeforeTheServerWithoutALoggedOnUser()
-        Dim output = RunHost("--login", Account, Password, "Save in GartaNia")
+    Public Sub SavingAMailFilesItAndItsAttachmentInTheFileItAnswers()
+        Dim config = Path.Combine(_hostDir, "GartaNia.exe.config")
+        Dim client = XDocument.Load(config)
+        Dim customServer = client.Descendants("setting").Single(Function(s) CStr(s.Attribute("name")) = "GartaNiaCustomServer").Element("value").Value
+        client.Descendants("setting").Single(Function(s) CStr(s.Attribute("name")) = "GartaNiaServer").Element("value").Value = customServer
+        client.Save(config)
+
+        Dim output = RunHost("--reply-to-file", "100", SaveButtonId)
         Assert.DoesNotContain("Dialog LoginForm", output)
-        Assert.Contains("Click ""Save in GartaNia"": OnClick raised", output)
-        Assert.Contains("Value must be a Com object", output)
-        Assert.Empty(XDocument.Load(_data).Root.Element("nodes").Elements("Document").Where(Function(d) CInt(d.Attribute("id")) > 1004))
+        Assert.Matches("User_LoadByAccount \(\d+\) account=" & Text.RegularExpressions.Regex.Escape(Environment.UserName) & " ", ServerOutput)
+        Assert.Contains("Click """ & SaveButtonId & """: OnClick raised", output)
+        Assert.Contains("Dialog ImportEMail", output)
+
+        Dim data = XDocument.Load(_data)
+        Dim nodes = data.Root.Element("nodes").Elements("Document")
+        Dim message = Assert.Single(nodes, Function(d) CStr(d.Attribute("name")) = "Offer for case 2024-117")
+        Assert.Equal("100", CStr(message.Attribute("parent")))
+        Assert.Equal("msg", CStr(message.Attribute("extension")))
+        Dim records = data.Root.Element("records")
+        Assert.Equal("3", CStr(records.Elements("Document").Single(Function(d) CStr(d.Attribute("id")) = CStr(message.Attribute("id"))).Attribute("createdBy")))
+        Dim attachment = Assert.Single(nodes, Function(d) CStr(d.Attribute("parent")) = CStr(message.Attribute("id")) AndAlso CStr(d.Attribute("parentNodeType")) = "5")
+        Assert.Equal("Offer", CStr(attachment.Attribute("name")))
+        Dim version = records.Elements("DocumentVersion").Single(Function(v) CStr(v.Attribute("documentId")) = CStr(attachment.Attribute("id")))
+        Dim content = records.Elements("DocumentContent").Single(Function(c) CStr(c.Attribute("path")) = CStr(version.Attribute("contentPath")))
+        Assert.Equal(Enumerable.Range(0, 300).Select(Function(i) CByte(i Mod 256)).ToArray(), Convert.FromBase64String(CStr(content.Attribute("content"))))
     End Sub
 
     ' The signing button: Word opens the phrase template demo checked out; the add-in logs on through

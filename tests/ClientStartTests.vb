@@ -9,8 +9,10 @@ Public Class ClientStartTests
 
     Private Shared ReadOnly ClientAssembly As Assembly = GetType(GartaNia.Client.ItemMoveHelper).Assembly
 
+    ' Made without its constructor: the constructor joins the application's unhandled-exception dialog
+    ' to every later WinForms exception of the test process, where it would wait for a click.
     Private Shared Function NewApplication() As Object
-        Return Activator.CreateInstance(ClientAssembly.GetType("GartaNia.Client.My.MyApplication", True), nonPublic:=True)
+        Return Runtime.Serialization.FormatterServices.GetUninitializedObject(ClientAssembly.GetType("GartaNia.Client.My.MyApplication", True))
     End Function
 
     Private Shared Function Invoke(target As Object, name As String, ParamArray args As Object()) As Object

@@ -88,7 +88,7 @@ End Sub
 
     <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
      Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
-     Global.System.Configuration.DefaultSettingValueAttribute("")>  _
+     Global.System.Configuration.DefaultSettingValueAttribute("http://127.0.0.1:8790/GartaNia/GartaNiaWebServer/Service.asmx")>  _
     Public ReadOnly Property GartaNiaCustomServer() As String
         Get
             Return CType(Me("GartaNiaCustomServer"),String)

@@ -45,13 +45,13 @@ Public Class DistributionADXWordTaskPane
             ' Each COM reference is released only if it was acquired, so Word is not left holding
             ' them after an early failure.
             If mergeCodeFields IsNot Nothing Then
-                Runtime.InteropServices.Marshal.ReleaseComObject(mergeCodeFields)
+                Marshal.ReleaseComObject(mergeCodeFields)
             End If
             If selection IsNot Nothing Then
-                Runtime.InteropServices.Marshal.ReleaseComObject(selection)
+                Marshal.ReleaseComObject(selection)
             End If
             If doc IsNot Nothing Then
-                Runtime.InteropServices.Marshal.ReleaseComObject(doc)
+                Marshal.ReleaseComObject(doc)
             End If
         End Try
     End Sub

@@ -77,7 +77,7 @@ Public Class PhraseLibraryADXOlForm
         ' ignored and leaves the file in the temp folder.
         If sourceCopy IsNot Nothing Then
           sourceCopy.Close(False)
-          Runtime.InteropServices.Marshal.ReleaseComObject(sourceCopy)
+          Marshal.ReleaseComObject(sourceCopy)
         End If
         Try
           If tempCopyPath IsNot Nothing AndAlso System.IO.File.Exists(tempCopyPath) Then System.IO.File.Delete(tempCopyPath)
@@ -85,8 +85,8 @@ Public Class PhraseLibraryADXOlForm
         End Try
       End Try
 
-      Runtime.InteropServices.Marshal.ReleaseComObject(selection)
-      Runtime.InteropServices.Marshal.ReleaseComObject(outlookDoc)
+      Marshal.ReleaseComObject(selection)
+      Marshal.ReleaseComObject(outlookDoc)
     Else
       MsgBox(Label.GetLabel("@PL_PlaceCursorAndTryAgain"), , "GartaNia")
       Exit Sub
@@ -127,17 +127,17 @@ Public Class PhraseLibraryADXOlForm
       tempDocument.SaveAs(tempDocumentPath, Word.WdSaveFormat.wdFormatXMLDocument, oMissing, oMissing, oMissing, oMissing, oMissing, oMissing, oMissing, oMissing, oMissing)
       tempDocument.Close(oMissing, oMissing, oMissing)
 
-      If tempDocument IsNot Nothing Then Runtime.InteropServices.Marshal.ReleaseComObject(tempDocument)
+      If tempDocument IsNot Nothing Then Marshal.ReleaseComObject(tempDocument)
 
       app.Quit(oMissing, oMissing, oMissing)
-      Runtime.InteropServices.Marshal.ReleaseComObject(app)
+      Marshal.ReleaseComObject(app)
     Else
       MsgBox(Label.GetLabel("@PL_SelectTextAndTryAgain"), , "GartaNia")
       Exit Sub
     End If
 
-    Runtime.InteropServices.Marshal.ReleaseComObject(selection)
-    Runtime.InteropServices.Marshal.ReleaseComObject(outlookDoc)
+    Marshal.ReleaseComObject(selection)
+    Marshal.ReleaseComObject(outlookDoc)
 
 
 
@@ -212,9 +212,9 @@ Public Class PhraseLibraryADXOlForm
     Finally
       ' Runs on every path, including a rethrow, and releases the objects in reverse order of
       ' acquisition.
-      If fields IsNot Nothing Then Runtime.InteropServices.Marshal.ReleaseComObject(fields)
-      If selection IsNot Nothing Then Runtime.InteropServices.Marshal.ReleaseComObject(selection)
-      If oDoc IsNot Nothing Then Runtime.InteropServices.Marshal.ReleaseComObject(oDoc)
+      If fields IsNot Nothing Then Marshal.ReleaseComObject(fields)
+      If selection IsNot Nothing Then Marshal.ReleaseComObject(selection)
+      If oDoc IsNot Nothing Then Marshal.ReleaseComObject(oDoc)
     End Try
 
 

@@ -53,7 +53,7 @@ Public Class PhraseLibraryADXWordTaskPane
                 End If
             End Try
 
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(selection)
+            Marshal.ReleaseComObject(selection)
         Else
             MsgBox(Label.GetLabel("@PL_PlaceCursorAndTryAgain"), MsgBoxStyle.OkOnly, "GartaNia")
         End If
@@ -101,13 +101,13 @@ Public Class PhraseLibraryADXWordTaskPane
             Finally
                 ' Each reference is checked, because the failure can come before it is assigned.
                 If fields IsNot Nothing Then
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(fields)
+                    Marshal.ReleaseComObject(fields)
                 End If
                 If selection IsNot Nothing Then
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(selection)
+                    Marshal.ReleaseComObject(selection)
                 End If
                 If wordDocument IsNot Nothing Then
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(wordDocument)
+                    Marshal.ReleaseComObject(wordDocument)
                 End If
             End Try
         Else
@@ -136,13 +136,13 @@ Public Class PhraseLibraryADXWordTaskPane
             document.SaveAs(tempFilePath, 16)
             document.Close()
             If document IsNot Nothing Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(document)
+                Marshal.ReleaseComObject(document)
             End If
         Else
             MsgBox(Label.GetLabel("@PL_SelectTextAndTryAgain"), MsgBoxStyle.OkOnly, "GartaNia")
             Exit Sub
         End If
-        System.Runtime.InteropServices.Marshal.ReleaseComObject(selection)
+        Marshal.ReleaseComObject(selection)
 
         ' Every creation type other than NewPhrase is uploaded as a new version, with the type
         ' passed on.
@@ -199,10 +199,10 @@ Public Class PhraseLibraryADXWordTaskPane
             End Try
         Finally
             If document IsNot Nothing Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(document)
+                Marshal.ReleaseComObject(document)
             End If
             If documents IsNot Nothing Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(documents)
+                Marshal.ReleaseComObject(documents)
             End If
         End Try
 

@@ -48,11 +48,11 @@ Module PhraseWordAppPool
                 Dim document As Word.Document = documents.Add()
                 document.SaveAs(CObj(tempPath), 16)
                 document.Close(False)
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(document)
+                Marshal.ReleaseComObject(document)
                 ' Opened read-only with Visible set to False.
                 Dim reopened As Word.Document = _wordApp.Documents.Open(CObj(tempPath), missing, True, missing, missing, missing, missing, missing, missing, missing, missing, False)
                 reopened.Close(False)
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(reopened)
+                Marshal.ReleaseComObject(reopened)
                 _warmed = True
                 watch.Stop()
                 AddinModule.Track("Phrase Word pool warm-up completed in " & CStr(watch.ElapsedMilliseconds) & " ms")
@@ -88,7 +88,7 @@ Module PhraseWordAppPool
             Catch ex As Exception
             End Try
             Try
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(_wordApp)
+                Marshal.ReleaseComObject(_wordApp)
             Catch ex As Exception
             End Try
             _wordApp = Nothing

@@ -177,10 +177,10 @@ Partial Public Class SigningPanelControl
             Finally
                 'cleanly release com objects
                 If docWord IsNot Nothing Then
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(docWord)
+                    Marshal.ReleaseComObject(docWord)
                 End If
-                If docPropertiesWord IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(docPropertiesWord)
-                If justObjWord IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(justObjWord)
+                If docPropertiesWord IsNot Nothing Then Marshal.ReleaseComObject(docPropertiesWord)
+                If justObjWord IsNot Nothing Then Marshal.ReleaseComObject(justObjWord)
             End Try
         End If
 
@@ -250,10 +250,10 @@ Partial Public Class SigningPanelControl
                 Thread.CurrentThread.CurrentCulture = currentCulture
                 'cleanly release com objects
                 If wbXL IsNot Nothing Then
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(wbXL)
+                    Marshal.ReleaseComObject(wbXL)
                 End If
-                If docPropertiesXL IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(docPropertiesXL)
-                If justObjXL IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(justObjXL)
+                If docPropertiesXL IsNot Nothing Then Marshal.ReleaseComObject(docPropertiesXL)
+                If justObjXL IsNot Nothing Then Marshal.ReleaseComObject(justObjXL)
             End Try
         End If
 
@@ -424,11 +424,11 @@ Partial Public Class SigningPanelControl
 
         Finally
             'cleanup com objects
-            If topImageShape IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(topImageShape)
-            If nextImageShape IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(nextImageShape)
-            If objInlineShapes IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objInlineShapes)
-            If Selection IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(Selection)
-            If objDocument IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(objDocument)
+            If topImageShape IsNot Nothing Then Marshal.ReleaseComObject(topImageShape)
+            If nextImageShape IsNot Nothing Then Marshal.ReleaseComObject(nextImageShape)
+            If objInlineShapes IsNot Nothing Then Marshal.ReleaseComObject(objInlineShapes)
+            If Selection IsNot Nothing Then Marshal.ReleaseComObject(Selection)
+            If objDocument IsNot Nothing Then Marshal.ReleaseComObject(objDocument)
         End Try
 
     End Sub
@@ -495,8 +495,8 @@ Partial Public Class SigningPanelControl
 
         Finally
             'cleanup com objects
-            If wsXL IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(wsXL)
-            If selectedCell IsNot Nothing Then System.Runtime.InteropServices.Marshal.ReleaseComObject(selectedCell)
+            If wsXL IsNot Nothing Then Marshal.ReleaseComObject(wsXL)
+            If selectedCell IsNot Nothing Then Marshal.ReleaseComObject(selectedCell)
 
 
         End Try

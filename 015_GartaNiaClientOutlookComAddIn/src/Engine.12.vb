@@ -363,7 +363,7 @@ Partial Public Class Engine
                             End If
                             CType(instApp, Word.Application).Application.ActiveDocument.Close()
                             If CType(instApp, Word.Application).Application IsNot Nothing Then
-                                System.Runtime.InteropServices.Marshal.ReleaseComObject(CType(instApp, Word.Application).Application)
+                                Marshal.ReleaseComObject(CType(instApp, Word.Application).Application)
                             End If
                         End If
                         If TypeOf workBook Is PowerPoint.Presentation Then
@@ -376,7 +376,7 @@ Partial Public Class Engine
                             CType(instApp, Visio.Application).Application.ActiveDocument.SaveAs(documentFullLocalPath)
                             CType(instApp, Visio.Application).Application.ActiveDocument.Close()
                             If CType(instApp, Visio.Application).Application IsNot Nothing Then
-                                System.Runtime.InteropServices.Marshal.ReleaseComObject(CType(instApp, Visio.Application).Application)
+                                Marshal.ReleaseComObject(CType(instApp, Visio.Application).Application)
                             End If
                         End If
                         If TypeOf workBook Is MSProject.Project Then

@@ -329,7 +329,7 @@ Partial Public Class Engine
             If obj Is Nothing Then
                 Return
             End If
-            Runtime.InteropServices.Marshal.ReleaseComObject(obj)
+            Marshal.ReleaseComObject(obj)
         Catch e As Exception
             ' do nothing
         End Try
@@ -502,10 +502,10 @@ Partial Public Class Engine
             Track("Engine -> GetActiveWindowFromOutlook() -> Exception:" + ex.ToString)
         Finally
             If insp IsNot Nothing Then
-                Runtime.InteropServices.Marshal.ReleaseComObject(insp)
+                Marshal.ReleaseComObject(insp)
             End If
             If expl IsNot Nothing Then
-                Runtime.InteropServices.Marshal.ReleaseComObject(expl)
+                Marshal.ReleaseComObject(expl)
             End If
         End Try
 

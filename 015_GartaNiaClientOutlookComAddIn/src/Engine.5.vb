@@ -90,7 +90,7 @@ Partial Public Class Engine
             For i = 1 To selection.Count
                 Dim item As Object = selection.Item(i)
                 If OutlookMail.IsTypeOfItemValid(item) Then
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(item)
+                    Marshal.ReleaseComObject(item)
                     Return True
                 End If
             Next
@@ -100,10 +100,10 @@ Partial Public Class Engine
             Return False
         Finally
             If selection IsNot Nothing Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(selection)
+                Marshal.ReleaseComObject(selection)
             End If
             If explorer IsNot Nothing Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(explorer)
+                Marshal.ReleaseComObject(explorer)
             End If
         End Try
 
@@ -148,7 +148,7 @@ Partial Public Class Engine
 
                 End If
                 If Not item Is Nothing Then
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(item)
+                    Marshal.ReleaseComObject(item)
                 End If
             Next
 
@@ -170,10 +170,10 @@ Partial Public Class Engine
             Return (invalidCounter > 0)
         Finally
             If selection IsNot Nothing Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(selection)
+                Marshal.ReleaseComObject(selection)
             End If
             If explorer IsNot Nothing Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(explorer)
+                Marshal.ReleaseComObject(explorer)
             End If
         End Try
     End Function

@@ -52,7 +52,8 @@ Partial Public Class JobHandler
             If caller.WithAuthentication AndAlso _Data.FindUserByPassword(caller.UserName, String.Empty, caller.Password) Is Nothing Then
                 ' The signed-in user's credentials travel with every call of the authenticated
                 ' methods; a wrong or missing pair is the server's authentication failure.
-                answer = ExceptionAnswer("UserNotFoundException", String.Format("User '{0}' was not found or the password is wrong.", caller.UserName), "WebService.PerformAuthentication")
+                Dim refusal As String = String.Format("User '{0}' was not found or the password is wrong.", caller.UserName)
+                answer = ExceptionAnswer("UserNotFoundException", refusal, refusal & " (WebService.PerformAuthentication)")
             Else
                 If Not String.IsNullOrEmpty(caller.InstanceGuid) Then _Sessions(caller.InstanceGuid) = DateTime.Now
                 answer = RunJob(name, p, caller)
@@ -153,6 +154,10 @@ Partial Public Class JobHandler
             Case "UploadDocumentContentPackageContent", "GetDocumentContentPackageContent", "DocumentImportCreateFromEmailAttachment",
                  "MetaForm_Field_Model_LoadResponsibleField", "GetPathPathElement", "SaveEmailDestinationLog", "GetAllOutlookExclusion", "DocumentType_LoadAll", "GetDocumentDirectionList", "LoadPreferencesByUserIdNew"
                 Return RunImportJob(name, p, caller)
+
+            ' ---- the Office add-in's save wizard: where a mail was filed before (JobHandler.ADD3.vb) ----
+            Case "LoadEmailDestinationLogByEmailKey"
+                Return RunMailDestinationJob(name, p, caller)
 
             ' ---- the Office add-in: checked-out documents, configurations, integrations (JobHandler.Addin.vb) ----
             Case "LoadCheckedOutDocuments", "WebService_Configuration_LoadConfigurationByType", "IntegrationAutomaticFileCreationLoadAll",

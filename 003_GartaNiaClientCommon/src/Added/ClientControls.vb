@@ -275,7 +275,6 @@ Namespace Global.GartaNia.Client.UI.GartaniaTreeView
     Public Class FileLocationTreeView
         Inherits GartaniaTreeView
 
-        Private Const DummyNodeName As String = "__dummy__"
         Private ReadOnly _NodesToVerify As New List(Of DevComponents.AdvTree.Node)
 
         Public Sub New()
@@ -284,14 +283,8 @@ Namespace Global.GartaNia.Client.UI.GartaniaTreeView
 
         ' The designer's settings of the tree.
         Public Property AreEventsAllowed As Boolean = True
-        Public Property CrumbBar As DevComponents.DotNetBar.CrumbBar
         Public Property CurrentContextMenu As System.Windows.Forms.ContextMenuStrip
-        Public Property DragDropNodeCopyEnabled As Boolean
-        Public Property FormattingEnabled As Boolean = True
         Public Property IsDailyMailAllowed As Boolean
-        Public Property IsStylesSupported As Boolean = True
-        Public Property NodeIsFound As Boolean
-        Public Property NodeIsSearchResult As Boolean
         Public Property ParentId As Integer
         Public Property ParentType As Global.GartaNia.Fundamentals.Enums.NodeType
         Public Property SearchText As String
@@ -299,27 +292,13 @@ Namespace Global.GartaNia.Client.UI.GartaniaTreeView
         Public Property ShowFileShortCuts As Boolean
         Public Property SkipPermissions As Boolean
         Public Property SkipVirtualRootNode As Boolean
-        Public Property SupportOutlookScroll As Boolean
         Public Property CallFromWizard As Boolean
         Public Property AllowMultySelectByCTRLClick As Boolean
         Public Property AutoSelectLastUsedFolder As Boolean
         Public Property DestinationRootNode As DevComponents.AdvTree.Node
 
-        Private Shared ReadOnly Property Provider As Global.GartaNia.Fundamentals.Model.Provider
-            Get
-                Return Global.GartaNia.Client.Common.MyApplication.Provider
-            End Get
-        End Property
-
-        ''' <summary>The model node of the selected tree node; Nothing when none is selected.</summary>
-        Public ReadOnly Property SelectedNodeBase As Global.GartaNia.Fundamentals.Model.Nodes.NodeBase
-            Get
-                Return If(SelectedNode Is Nothing, Nothing, TryCast(SelectedNode.Tag, Global.GartaNia.Fundamentals.Model.Nodes.NodeBase))
-            End Get
-        End Property
-
         ''' <summary>A tree node for model, with a dummy child when model has children.</summary>
-        Public Function CreateTreeNode(model As Global.GartaNia.Fundamentals.Model.Nodes.NodeBase) As DevComponents.AdvTree.Node
+        Public Overrides Function CreateTreeNode(model As Global.GartaNia.Fundamentals.Model.Nodes.NodeBase) As DevComponents.AdvTree.Node
             Dim node As New DevComponents.AdvTree.Node(model.Name) With {.Tag = model, .Tooltip = model.ToolTip, .CheckBoxVisible = ShowCheckBoxes}
             node.Image = Global.GartaNia.Client.Images.GetBitmap(model.Image)
             If model.HasChildren Then node.Nodes.Add(New DevComponents.AdvTree.Node() With {.Name = DummyNodeName})

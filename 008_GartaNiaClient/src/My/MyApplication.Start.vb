@@ -58,6 +58,12 @@ Namespace My
         End Sub
 
         Private Sub AddHandlersToProvider()
+            ' The events are Shared: a handler is added once, however often the providers are made.
+            RemoveHandler Fundamentals.Model.Providers.WebService.Provider.SecurityExceptionOccured, AddressOf OnSecurityExceptionOccured
+            RemoveHandler Fundamentals.Model.Providers.WebService.Provider.ServerUnableToStart, AddressOf OnServerUnableToStart
+            RemoveHandler Fundamentals.Model.Providers.WebService.Provider.SoapExceptionOccured, AddressOf OnSoapExceptionOccured
+            RemoveHandler Fundamentals.Model.Providers.WebService.Provider.UserExceptionOccured, AddressOf OnUserExceptionOccured
+            RemoveHandler Fundamentals.Model.Providers.WebService.Provider.WebServerOffline, AddressOf OnWebServerOffline
             AddHandler Fundamentals.Model.Providers.WebService.Provider.SecurityExceptionOccured, AddressOf OnSecurityExceptionOccured
             AddHandler Fundamentals.Model.Providers.WebService.Provider.ServerUnableToStart, AddressOf OnServerUnableToStart
             AddHandler Fundamentals.Model.Providers.WebService.Provider.SoapExceptionOccured, AddressOf OnSoapExceptionOccured
@@ -92,6 +98,9 @@ Namespace My
             ' Until a user has logged on there is no shared provider: the login form's provider sends
             ' its own account and password (a shared one would send its credentials instead).
             Fundamentals.Model.Provider.SharedOnlineProvider = Nothing
+            ' A wrong account or password is the login form's to report (it stays open); the handler that
+            ' ends the program on a user exception comes back with the user's providers.
+            RemoveHandler Fundamentals.Model.Providers.WebService.Provider.UserExceptionOccured, AddressOf OnUserExceptionOccured
             Dim login As New LoginForm(False, LastUsedLoginInfo)
             Dim result As DialogResult = login.ShowDialog()
             IsLoginFormShown = False

@@ -1,8 +1,10 @@
 ' The person at the host example's screen: the add-in's modal forms (shown on the host's thread or on
 ' the add-in's own threads) would wait for someone to answer them. This watcher prints each form the
 ' add-in opens, with its texts, and answers it through the form's own controls as a person would: the
-' login form gets the account and password given with --login and its OK button is clicked; any other
-' form (a message, an error) is closed with its accept button, else its cancel button, else closed.
+' login form gets the account and password given with --login and its OK button is clicked; a wizard
+' (the save wizard) is taken through its pages with its Next button and ended with Finish once that
+' is enabled, as a person who accepts what the wizard proposes; any other form (a message, an error)
+' is closed with its accept button, else its cancel button, else closed.
 ' Office and the add-in framework would not do this; the example says so in its output.
 
 Module Dialogs
@@ -68,7 +70,60 @@ Module Dialogs
                 End If
             End If
         End If
+        Dim wizard As DevComponents.DotNetBar.Wizard = AllControls(form).OfType(Of DevComponents.DotNetBar.Wizard)().FirstOrDefault()
+        If wizard IsNot Nothing Then
+            ' The wizard fills its pages while it is shown: it is answered step by step from a
+            ' thread of its own, leaving the form's thread free.
+            Dim answering As New Threading.Thread(Sub() AnswerWizard(form, wizard)) With {.IsBackground = True}
+            answering.Start()
+            Return
+        End If
         CloseForm(form)
+    End Sub
+
+    ''' <summary>
+    ''' Next until the wizard offers Finish (on its last page, or where Next is off), then Finish;
+    ''' a wizard that offers neither within a minute is closed with its Cancel button.
+    ''' </summary>
+    Private Sub AnswerWizard(ByVal form As Form, ByVal wizard As DevComponents.DotNetBar.Wizard)
+        Dim deadline As Date = Date.Now.AddMinutes(1)
+        Dim finished As Boolean = False
+        While Date.Now < deadline
+            Threading.Thread.Sleep(500)
+            Dim done As Boolean = False
+            Try
+                form.Invoke(New Action(
+                    Sub()
+                        If Not form.Visible Then
+                            done = True
+                            Return
+                        End If
+                        If finished Then Return
+                        Dim page As Integer = wizard.WizardPages.IndexOf(wizard.SelectedPage)
+                        Dim canGoOn As Boolean = wizard.NextButtonControl.Enabled AndAlso wizard.NextButtonControl.Visible AndAlso page < wizard.WizardPages.Count - 1
+                        If wizard.FinishButtonControl.Enabled AndAlso Not canGoOn Then
+                            Console.WriteLine("  the host clicked """ & wizard.FinishButtonControl.Text & """ on page " & (page + 1) & " of the wizard (a person's answer, not Office's)")
+                            finished = True
+                            wizard.FinishButtonControl.PerformClick()
+                        ElseIf canGoOn Then
+                            Console.WriteLine("  the host clicked """ & wizard.NextButtonControl.Text & """ on page " & (page + 1) & " of the wizard")
+                            wizard.NextButtonControl.PerformClick()
+                        End If
+                    End Sub))
+            Catch ex As Exception
+                ' The form closed between the look and the click.
+                done = True
+            End Try
+            If done Then
+                Console.WriteLine("  the wizard " & form.GetType().Name & " closed")
+                Return
+            End If
+        End While
+        Console.WriteLine("  the wizard " & If(finished, "stayed open after Finish", "offered no Finish") & " within a minute: it is closed")
+        Try
+            form.Invoke(New Action(Sub() CloseForm(form)))
+        Catch ex As Exception
+        End Try
     End Sub
 
     Private Sub CloseForm(ByVal form As Form)

@@ -3,14 +3,17 @@
 ' loads the add-in, it makes the AddinModule and connects it to the Outlook stand-in's Application,
 ' loads its ribbons, then makes an e-mail, selects and opens it, asks the ribbon buttons for their
 ' properties (which raises PropertyChanging), clicks the buttons named on the command line (by caption
-' or id), sends an e-mail and shuts the add-in down, printing what the add-in did at each step. With
+' or id), sends an e-mail and shuts the add-in down, printing what the add-in did at each step. The
+' e-mail carries an attachment (Offer.pdf); with --reply-to-file id it answers a mail sent from that
+' GartaNia file, so its body ends with the file's tag as GartaNia writes it (where the add-in's save
+' wizard files it). With
 ' --word it plays Word instead: a new document, the ribbon, the clicks and the task panes the add-in
 ' has Word show. Messages the add-in posts to itself are handed on between the steps.
 '
 ' The add-in's modal forms are answered by Dialogs (a person's answers; the login form with the
 ' account and password of --login).
 '
-'   xvfb-run -a mono AddinHost.exe [--word [--open file]] [--login account password] ["Save in GartaNia" ...]
+'   xvfb-run -a mono AddinHost.exe [--word [--open file]] [--login account password] [--reply-to-file id] ["Save in GartaNia" ...]
 Module Program
 
     Private ReadOnly ExplorerRibbonId As String = "Microsoft.Outlook.Explorer"
@@ -25,6 +28,12 @@ Module Program
             Dialogs.Start(Nothing, Nothing)
         End If
         If args.Length > 0 AndAlso args(0) = "--word" Then Return RunWord(args.Skip(1).ToArray())
+        Dim replyTo As Integer = Array.IndexOf(args, "--reply-to-file")
+        Dim caseFileId As Integer = 0
+        If replyTo >= 0 AndAlso replyTo + 1 < args.Length Then
+            caseFileId = CInt(args(replyTo + 1))
+            args = args.Take(replyTo).Concat(args.Skip(replyTo + 2)).ToArray()
+        End If
         Dim outlookApp As New Outlook.ApplicationClass()
 
         ' The framework makes the module when Outlook loads the add-in by its ProgId.
@@ -47,11 +56,17 @@ Module Program
         mail.Subject = "Offer for case 2024-117"
         mail.To = "case.worker@example.org"
         mail.Body = "Please file the attached offer under the case."
+        If caseFileId > 0 Then mail.Body &= vbCrLf & GartaNia.Fundamentals.Model.Email.Email.CreateParentTag(caseFileId, GartaNia.Fundamentals.Enums.NodeType.File)
+        Dim attachmentFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "addinhost-" & Process.GetCurrentProcess().Id)
+        IO.Directory.CreateDirectory(attachmentFolder)
+        Dim offer As String = IO.Path.Combine(attachmentFolder, "Offer.pdf")
+        IO.File.WriteAllBytes(offer, Enumerable.Range(0, 300).Select(Function(i) CByte(i Mod 256)).ToArray())
+        mail.Attachments.Add(offer)
         mail.Save()
         Dim explorer As Outlook.Explorer = outlookApp.ActiveExplorer()
         explorer.Selection.Add(mail)
         If outlookEvents IsNot Nothing Then outlookEvents.RaiseExplorerSelectionChange(explorer)
-        Console.WriteLine("E-mail """ & mail.Subject & """ selected in the explorer")
+        Console.WriteLine("E-mail """ & mail.Subject & """ (attachment Offer.pdf" & If(caseFileId > 0, ", a reply to file " & caseFileId, "") & ") selected in the explorer")
         Pump(addin)
         PrintButtons(addin, explorer)
 
@@ -87,6 +102,10 @@ Module Program
         Console.WriteLine("AddinBeginShutdown raised")
         If outlookEvents IsNot Nothing Then outlookEvents.RaiseQuit()
         Console.WriteLine("Outlook quit")
+        Try
+            IO.Directory.Delete(attachmentFolder, True)
+        Catch ex As IO.IOException
+        End Try
         Return 0
     End Function
 

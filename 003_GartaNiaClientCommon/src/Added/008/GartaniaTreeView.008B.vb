@@ -53,7 +53,7 @@ Namespace Global.GartaNia.Client.UI.GartaniaTreeView
         End Property
 
         ''' <summary>A tree node for model, with a "not loaded" child when model has children.</summary>
-        Public Function CreateTreeNode(model As Global.GartaNia.Fundamentals.Model.Nodes.NodeBase) As DevComponents.AdvTree.Node
+        Public Overridable Function CreateTreeNode(model As Global.GartaNia.Fundamentals.Model.Nodes.NodeBase) As DevComponents.AdvTree.Node
             Dim node As New DevComponents.AdvTree.Node(model.Name) With {.Tag = model, .DataKey = model.NodeType.ToString() & ":" & model.Id}
             node.Image = Global.GartaNia.Client.Images.GetBitmap(model.Image)
             EnableTooltip(node)
@@ -167,7 +167,8 @@ Namespace Global.GartaNia.Client.UI.GartaniaTreeView
             If model IsNot Nothing Then node.Tooltip = model.ToolTip
         End Sub
 
-        Public Sub DeselectNode(node As DevComponents.AdvTree.Node, action As DevComponents.AdvTree.eTreeAction)
+        ''' <summary>Deselects node when it is the selected one (the action may be left out).</summary>
+        Public Sub DeselectNode(node As DevComponents.AdvTree.Node, Optional action As DevComponents.AdvTree.eTreeAction = DevComponents.AdvTree.eTreeAction.Code)
             If node IsNot Nothing AndAlso SelectedNode Is node Then SelectedNode = Nothing
         End Sub
 

@@ -105,11 +105,6 @@ Namespace Global.GartaNia.Client.UI.GartaniaTreeView
             Return False
         End Function
 
-        ''' <summary>Deselects node when it is the selected one (the action may be left out).</summary>
-        Public Shadows Sub DeselectNode(node As DevComponents.AdvTree.Node, Optional action As DevComponents.AdvTree.eTreeAction = DevComponents.AdvTree.eTreeAction.Code)
-            If node IsNot Nothing AndAlso SelectedNode Is node Then SelectedNode = Nothing
-        End Sub
-
         ''' <summary>Selects the daily mail node of the top level; False when the tree has none.</summary>
         Public Function SelectDailyMailNode() As Boolean
             For Each node As DevComponents.AdvTree.Node In AllLoadedNodes(Nodes)

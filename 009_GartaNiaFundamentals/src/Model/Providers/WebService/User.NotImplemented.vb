@@ -5,10 +5,6 @@ Namespace Model.Providers.WebService
     ''' </summary>
     Partial Public Class User
 
-        Public Overrides Function LoadUserId() As Int32
-            Throw New NotImplementedException("LoadUserId is not implemented in WebServiceProvider")
-        End Function
-
         Public Overrides Function LoadNeedsIndexing() As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Users.User)
             Throw New NotImplementedException("LoadNeedsIndexing is not implemented in WebServiceProvider")
         End Function
