@@ -15,6 +15,7 @@ Public Class ImportTests
     Private ReadOnly _server As Process
     Private ReadOnly _previousProvider As Provider = MyApplication.Provider
     Private ReadOnly _previousSharedProvider As Provider = Settings.SharedProvider
+    Private ReadOnly _data As String
 
     Public Sub New()
         Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
@@ -22,9 +23,9 @@ Public Class ImportTests
         Dim port = CType(probe.LocalEndpoint, IPEndPoint).Port
         probe.Stop()
         Dim serverDir = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(ImportTests).Assembly.Location), "..", "..", "..", "stubs", "GartaNiaServer"))
-        Dim data = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xml")
-        IO.File.Copy(Path.Combine(serverDir, "data.xml"), data)
-        _server = New Process With {.StartInfo = New ProcessStartInfo("mono", $"""{Path.Combine(serverDir, "bin", "Debug", "GartaNiaServer.exe")}"" {port} ""{data}""") With {
+        _data = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xml")
+        IO.File.Copy(Path.Combine(serverDir, "data.xml"), _data)
+        _server = New Process With {.StartInfo = New ProcessStartInfo("mono", $"""{Path.Combine(serverDir, "bin", "Debug", "GartaNiaServer.exe")}"" {port} ""{_data}""") With {
             .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True}}
         AddHandler _server.OutputDataReceived, Sub(s, e)
                                                    SyncLock GetType(ImportTests)
@@ -185,6 +186,61 @@ Public Class ImportTests
 
         Assert.Equal(1, Archiving.ArchivingAction.TotalArchivedCount)
         Assert.Equal(0, Archiving.ArchivingAction.SuccessfullyArchivedCount)
+        Assert.Null(item.UserProperties.Find("DN"))
+        Assert.DoesNotContain(Nodes.NodeBase.LoadTreeLevel(provider, 100, NodeType.File, NodeType.File, showDocuments:=True), Function(d) d.Name = "Offer for the lease")
+    End Sub
+
+    ''' <summary>
+    ''' The mail's tag names a file that is locked: Next on the location page says which file (in
+    ''' the wizard's message box, read and closed by a timer running inside it), the wizard stays
+    ''' on that page and nothing is filed.
+    ''' </summary>
+    <Fact>
+    Public Sub NextDoesNotLeaveTheLocationPageForALockedFile()
+        Dim provider = SignIn()
+        Dim store = XDocument.Load(_data)
+        store.Root.Element("nodes").Elements("File").Single(Function(f) CStr(f.Attribute("id")) = "100").SetAttributeValue("locked", "1")
+        store.Save(_data)
+        provider.License.ReloadLicense() ' the stand-in reads its data file again
+        Dim item = NewMail(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString()), "Please find the offer attached." & vbCrLf & Email.Email.CreateParentTag(100, NodeType.File))
+        Dim message As String = Nothing
+        Dim pageAfterNext = -1
+        Dim failure As Exception = Nothing
+        Dim wizard As New Threading.Thread(
+            Sub()
+                Try
+                    Using form As New ImportEMail()
+                        form.AddEmail(New ItemMail(item))
+                        form.Show()
+                        Dim steps = FindControl(Of DevComponents.DotNetBar.Wizard)(form)
+                        Dim stopAt = DateTime.Now.AddSeconds(20)
+                        While DateTime.Now < stopAt AndAlso Not steps.NextButtonControl.Enabled
+                            Windows.Forms.Application.DoEvents()
+                            Threading.Thread.Sleep(50)
+                        End While
+                        Dim watch As New Windows.Forms.Timer With {.Interval = 100}
+                        AddHandler watch.Tick, Sub()
+                                                   For Each box In Windows.Forms.Application.OpenForms.OfType(Of Windows.Forms.Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
+                                                       message = CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box))
+                                                       box.Close()
+                                                   Next
+                                               End Sub
+                        watch.Start()
+                        steps.NextButtonControl.PerformClick()
+                        watch.Stop()
+                        pageAfterNext = steps.WizardPages.IndexOf(steps.SelectedPage)
+                    End Using
+                Catch ex As Exception
+                    failure = ex
+                End Try
+            End Sub) With {.IsBackground = True}
+        wizard.SetApartmentState(Threading.ApartmentState.STA)
+        wizard.Start()
+        Assert.True(wizard.Join(TimeSpan.FromSeconds(60)), "The wizard did not end (a message box is open).")
+        If failure IsNot Nothing Then Throw New Exception("The wizard failed.", failure)
+
+        Assert.Equal(0, pageAfterNext)
+        Assert.Contains("2026-0001 Office lease", message)
         Assert.Null(item.UserProperties.Find("DN"))
         Assert.DoesNotContain(Nodes.NodeBase.LoadTreeLevel(provider, 100, NodeType.File, NodeType.File, showDocuments:=True), Function(d) d.Name = "Offer for the lease")
     End Sub

@@ -119,10 +119,16 @@ Namespace DevComponents.DotNetBar
             Return auto
         End Function
 
+        ''' <summary>Raised before Back or Next changes the page; setting Cancel keeps the page.</summary>
+        Public Event WizardPageChanging As WizardCancelPageChangeEventHandler
+
         Private Sub Navigate(delta As Integer)
             If _selected Is Nothing Then Return
             Dim i = _pages.IndexOf(_selected) + delta
-            If i >= 0 AndAlso i < _pages.Count Then SelectedPage = _pages(i)
+            If i < 0 OrElse i >= _pages.Count Then Return
+            Dim e As New WizardCancelPageChangeEventArgs(_selected, _pages(i))
+            RaiseEvent WizardPageChanging(Me, e)
+            If Not e.Cancel Then SelectedPage = _pages(i)
         End Sub
 
 
@@ -139,6 +145,21 @@ Namespace DevComponents.DotNetBar
             If _selected Is Nothing AndAlso _pages.Count > 0 Then SelectedPage = _pages(0)
         End Sub
     End Class
+
+    ''' <summary>Event data of a wizard's page change that the handler may cancel.</summary>
+    Public Class WizardCancelPageChangeEventArgs
+        Inherits CancelEventArgs
+
+        Public Sub New(oldPage As WizardPage, newPage As WizardPage)
+            Me.OldPage = oldPage
+            Me.NewPage = newPage
+        End Sub
+
+        Public ReadOnly Property OldPage As WizardPage
+        Public ReadOnly Property NewPage As WizardPage
+    End Class
+
+    Public Delegate Sub WizardCancelPageChangeEventHandler(sender As Object, e As WizardCancelPageChangeEventArgs)
 
     ''' <summary>Header style of a wizard (kept as set).</summary>
     Public Class WizardHeaderStyle

@@ -155,6 +155,14 @@ Partial Public Class JobHandler
                  "MetaForm_Field_Model_LoadResponsibleField", "GetPathPathElement", "SaveEmailDestinationLog", "GetAllOutlookExclusion", "DocumentType_LoadAll", "GetDocumentDirectionList", "LoadPreferencesByUserIdNew"
                 Return RunImportJob(name, p, caller)
 
+            ' ---- the client's password change and home directory (JobHandler.T008.vb) ----
+            Case "User_PasswordHistory_AlreadyUsed", "User_SetHomeDirectory"
+                Return RunCurrentUserJob(name, p, caller)
+
+            ' ---- what the user may do on a record (JobHandler.Permission.vb) ----
+            Case "LoadPermission"
+                Return RunPermissionJob(name, p, caller)
+
             ' ---- the Office add-in's save wizard: where a mail was filed before (JobHandler.ADD3.vb) ----
             Case "LoadEmailDestinationLogByEmailKey"
                 Return RunMailDestinationJob(name, p, caller)

@@ -675,6 +675,11 @@ Partial Public Class Values
                 ' whether it does so on the calling thread (both read as a BooleanValue).
                 Case SettingEnum.Email_OutlookSuggestedContact, SettingEnum.Email_OutlookSuggestedContactInProcessMainThread
                     Return SettingValueType.BooleanValue
+                ' The password policy settings that the policy getters read as a DropDownValueNew.
+                Case SettingEnum.PasswordPolicyComplexity_MixedLowercaseUppercase, SettingEnum.PasswordPolicyComplexity_RequireNumbers,
+                     SettingEnum.PasswordPolicyComplexity_RequireSimbols, SettingEnum.PasswordPolicyComplexity_DomainNameConflicts,
+                     SettingEnum.PasswordPolicyHistoryOrder_CheckHistoryTimes, SettingEnum.PasswordPolicyHistoryOrder_MinimumAge
+                    Return SettingValueType.DropDownValueNew
                 ' Defined settings that appear in no Case end here. IsSettingMandatory treats
                 ' Unknown as mandatory, so an enum member that is never added to this list becomes
                 ' mandatory by default.

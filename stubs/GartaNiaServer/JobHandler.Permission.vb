@@ -1,0 +1,45 @@
+' Stands in for the permission job of the GartaNia application server that the client sends to learn
+' what the user may do on a record (a file, a file folder ...): the functions of the roles the data's
+' AllowableUserPermission records give that user on that record (tableId, recordId), read from the
+' roles' function lists (OrganizationalRole elements, the model's element form). A role given with
+' allowed="0" takes its functions away again. What the data does not hold is not granted.
+Partial Public Class JobHandler
+
+    ''' <summary>
+    ''' The permission job of RunJob's Select.
+    ''' </summary>
+    Private Function RunPermissionJob(ByVal name As String, ByVal p As Dictionary(Of String, String), ByVal caller As CallContext) As String
+        Select Case name
+            Case "LoadPermission"
+                Return PermissionAnswer(UserFunctions(P_(p, "tableId"), P_(p, "recordId"), P_(p, "userId")))
+        End Select
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' The function numbers the user's allowed roles on the record grant, less those of the
+    ''' roles denied there.
+    ''' </summary>
+    Private Function UserFunctions(ByVal tableId As String, ByVal recordId As String, ByVal userId As String) As IEnumerable(Of Integer)
+        Dim given = _Data.Records("AllowableUserPermission").Where(Function(r) CStr(r.Attribute("tableId")) = tableId AndAlso CStr(r.Attribute("recordId")) = recordId AndAlso CStr(r.Attribute("userId")) = userId).ToList()
+        Dim allowed = given.Where(Function(r) CStr(r.Attribute("allowed")) <> "0").SelectMany(Function(r) RoleFunctions(CStr(r.Attribute("roleId"))))
+        Dim denied = given.Where(Function(r) CStr(r.Attribute("allowed")) = "0").SelectMany(Function(r) RoleFunctions(CStr(r.Attribute("roleId"))))
+        Return allowed.Except(denied).Distinct().ToList()
+    End Function
+
+    Private Function RoleFunctions(ByVal roleId As String) As IEnumerable(Of Integer)
+        Dim role As XElement = _Data.FindRecord("OrganizationalRole", "roleId", roleId)
+        If role Is Nothing OrElse role.Element("functions") Is Nothing Then Return Enumerable.Empty(Of Integer)()
+        Return role.Element("functions").Elements().Select(Function(f) CInt(f.Attribute("functionId"))).ToList()
+    End Function
+
+    ''' <summary>
+    ''' The table in the form the client's PermissionHashTable.FromXml reads from the "dictionary"
+    ''' element: one PermissionHashTableItem (Key: the function number, Value: True) per function.
+    ''' </summary>
+    Private Shared Function PermissionAnswer(ByVal functions As IEnumerable(Of Integer)) As String
+        Return ObjectAnswer(New XElement("dictionary",
+                                         functions.Select(Function(f) New XElement("PermissionHashTableItem", New XElement("Key", f), New XElement("Value", True.ToString())))))
+    End Function
+
+End Class
