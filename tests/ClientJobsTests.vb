@@ -17,6 +17,9 @@ Public Class ClientJobsTests
     Private ReadOnly _previousProvider As Provider = MyApplication.Provider
     Private ReadOnly _previousSharedProvider As Provider = Settings.SharedProvider
     Private ReadOnly _previousLoggedUser As Users.User = MyApplication.LoggedUser
+    ' A shared online provider lends its credentials to every signed-in call of the process.
+    Private ReadOnly _previousOnlineProvider As Provider = Provider.SharedOnlineProvider
+    Private ReadOnly _previousRequestProvider As Provider = Global.GartaNia.Client.WebService.WSRequest.Provider
 
     Public Sub New()
         Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
@@ -53,6 +56,8 @@ Public Class ClientJobsTests
         MyApplication.Provider = _previousProvider
         Settings.SharedProvider = _previousSharedProvider
         MyApplication.LoggedUser = _previousLoggedUser
+        Provider.SharedOnlineProvider = _previousOnlineProvider
+        Global.GartaNia.Client.WebService.WSRequest.Provider = _previousRequestProvider
     End Sub
 
     Private Shared Function Anonymous() As Providers.WebService.Provider

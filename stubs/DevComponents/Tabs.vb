@@ -15,6 +15,20 @@ Namespace DevComponents.DotNetBar
             Next
         End Sub
 
+        ''' <summary>Items of another kind (the buttons of a backstage tab strip), shown after the tabs.</summary>
+        Friend ReadOnly Property OtherItems As New List(Of BaseItem)
+
+        Public Sub AddRange(items As BaseItem())
+            For Each i In items
+                If TypeOf i Is T Then
+                    Add(DirectCast(i, T))
+                Else
+                    OtherItems.Add(i)
+                    RaiseEvent Changed(Me, EventArgs.Empty)
+                End If
+            Next
+        End Sub
+
         Protected Overrides Sub InsertItem(index As Integer, item As T)
             MyBase.InsertItem(index, item)
             RaiseEvent Changed(Me, EventArgs.Empty)
@@ -157,6 +171,9 @@ Namespace DevComponents.DotNetBar
             Dim c As New SubItemsCollection(Nothing)
             For Each t In _tabs
                 c.Add(t)
+            Next
+            For Each i In _tabs.OtherItems
+                c.Add(i)
             Next
             Return c
         End Function
