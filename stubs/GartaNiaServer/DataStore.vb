@@ -106,6 +106,10 @@ Public Class DataStore
             random.GetBytes(saltBytes)
         End Using
         Dim salt As String = Convert.ToBase64String(saltBytes)
+        ' The password it replaces joins the account's history (the password-history check reads it).
+        If accountElement.Attribute("hash") IsNot Nothing Then
+            accountElement.Add(New XElement("Previous", New XAttribute("salt", CStr(accountElement.Attribute("salt"))), New XAttribute("hash", CStr(accountElement.Attribute("hash")))))
+        End If
         accountElement.SetAttributeValue("salt", salt)
         accountElement.SetAttributeValue("hash", HashPassword(password, salt))
         accountElement.Element("User").SetAttributeValue("hasPassword", "1")
@@ -118,6 +122,16 @@ Public Class DataStore
     ''' scrypt over the password followed by the salt, the order in which the server's own user
     ''' provider joins them; the salt is also scrypt's salt.
     ''' </summary>
+    ''' <summary>
+    ''' Whether the user with userId has password now or had it before (its account's history).
+    ''' </summary>
+    Public Function WasPasswordUsed(ByVal userId As String, ByVal password As String) As Boolean
+        Dim accountElement As XElement = Accounts.FirstOrDefault(Function(a) a.Element("User") IsNot Nothing AndAlso CStr(a.Element("User").Attribute("userId")) = userId)
+        If accountElement Is Nothing Then Return False
+        Return {accountElement}.Concat(accountElement.Elements("Previous")).Any(
+            Function(entry) Not String.IsNullOrEmpty(CStr(entry.Attribute("salt"))) AndAlso HashPassword(If(password, ""), CStr(entry.Attribute("salt"))) = CStr(entry.Attribute("hash")))
+    End Function
+
     Private Shared Function HashPassword(ByVal password As String, ByVal salt As String) As String
         Dim key As Byte() = SCrypt.Generate(Encoding.UTF8.GetBytes(password & salt), Encoding.UTF8.GetBytes(salt), SCRYPT_N, SCRYPT_R, SCRYPT_P, HASH_LENGTH)
         Return Convert.ToBase64String(key)

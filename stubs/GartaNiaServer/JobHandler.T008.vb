@@ -1,6 +1,6 @@
 ' Stands in for the jobs of the GartaNia application server that the client's forms of the current
-' user send: the password change asks whether the user used that password before (this stand-in keeps
-' no older passwords, so the one it knows is the user's current password); the home-directory form
+' user send: the password change asks whether the user used that password before (the current one or
+' one it replaced, which the data keeps per account); the home-directory form
 ' stores the user's home directory (read back with the user).
 Partial Public Class JobHandler
 
@@ -10,9 +10,7 @@ Partial Public Class JobHandler
     Private Function RunCurrentUserJob(ByVal name As String, ByVal p As Dictionary(Of String, String), ByVal caller As CallContext) As String
         Select Case name
             Case "User_PasswordHistory_AlreadyUsed"
-                Dim user As XElement = _Data.FindUser("userId", P_(p, "userId"))
-                If user Is Nothing Then Return "False"
-                Return (_Data.FindUserByPassword(CStr(user.Attribute("account")), CStr(user.Attribute("domain")), P_(p, "password")) IsNot Nothing).ToString()
+                Return _Data.WasPasswordUsed(P_(p, "userId"), P_(p, "password")).ToString()
             Case "User_SetHomeDirectory"
                 Dim user As XElement = _Data.FindUser("userId", P_(p, "userId"))
                 If user Is Nothing Then Return String.Empty
