@@ -30,13 +30,10 @@ Public Class AddinTests
     Private ReadOnly _document As String
 
     Public Sub New()
-        Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
-        probe.Start()
-        Dim port = CType(probe.LocalEndpoint, IPEndPoint).Port
-        probe.Stop()
+        Dim port = ServerStandIn.FreePort()
         Dim root = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(AddinTests).Assembly.Location), "..", "..", ".."))
-        Dim serverDir = Path.Combine(root, "stubs", "GartaNiaServer")
-        Dim serverExe = Path.Combine(serverDir, "bin", "Debug", "GartaNiaServer.exe")
+        Dim serverDir = ServerStandIn.Folder
+        Dim serverExe = ServerStandIn.Exe
         _hostDir = Path.Combine(Path.GetTempPath(), "addinhost-" & Guid.NewGuid().ToString("N"))
         Dim checkOutDir = Path.Combine(_hostDir, "GartaNia", "Checked Out")
         Directory.CreateDirectory(checkOutDir)
@@ -75,26 +72,12 @@ Public Class AddinTests
         store.Root.Descendants("UserPreferences").First().Parent.Add(preferences)
         store.Save(_data)
 
-        _server = New Process With {.StartInfo = New ProcessStartInfo("mono", $"""{serverExe}"" {port} ""{_data}""") With {
-            .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True}}
         ' The stand-in reads a mail filed by a Windows (single sign-on) client from the path the client names.
-        _server.StartInfo.EnvironmentVariables("MONO_IOMAP") = "all"
-        AddHandler _server.OutputDataReceived, Sub(sender, e)
-                                                   SyncLock _serverOutput
-                                                       _serverOutput.AppendLine(e.Data)
-                                                   End SyncLock
-                                               End Sub
-        _server.Start()
-        _server.BeginOutputReadLine()
-        For i = 1 To 100
-            Try
-                Using client As New Sockets.TcpClient("127.0.0.1", port)
-                End Using
-                Exit For
-            Catch ex As Sockets.SocketException
-                Threading.Thread.Sleep(100)
-            End Try
-        Next
+        _server = ServerStandIn.Start(port, _data, Sub(line)
+                                                       SyncLock _serverOutput
+                                                           _serverOutput.AppendLine(line)
+                                                       End SyncLock
+                                                   End Sub, ioMap:=True)
     End Sub
 
     ''' <summary>A document of the tree checked out to demo (user 1), its copy at checkOutPath.</summary>

@@ -22,32 +22,9 @@ Public Class ClientJobsTests
     Private ReadOnly _previousRequestProvider As Provider = Global.GartaNia.Client.WebService.WSRequest.Provider
 
     Public Sub New()
-        Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
-        probe.Start()
-        Dim port = CType(probe.LocalEndpoint, IPEndPoint).Port
-        probe.Stop()
-        Dim serverDir = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(ClientJobsTests).Assembly.Location), "..", "..", "..", "stubs", "GartaNiaServer"))
-        Dim data = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xml")
-        IO.File.Copy(Path.Combine(serverDir, "data.xml"), data)
-        _server = New Process With {.StartInfo = New ProcessStartInfo("mono", $"""{Path.Combine(serverDir, "bin", "Debug", "GartaNiaServer.exe")}"" {port} ""{data}""") With {
-            .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True}}
-        AddHandler _server.OutputDataReceived, Sub(s, e)
-                                                   SyncLock GetType(ClientJobsTests)
-                                                       IO.File.AppendAllText(Path.Combine(Path.GetTempPath(), "ClientJobsTests.server.log"), e.Data & vbLf)
-                                                   End SyncLock
-                                               End Sub
-        _server.Start()
-        _server.BeginOutputReadLine()
+        Dim port = ServerStandIn.FreePort()
+        _server = ServerStandIn.Start(port, ServerStandIn.CopyData(), ServerStandIn.LogTo("ClientJobsTests.server.log"))
         Dim url = "http://127.0.0.1:" & port
-        For i = 1 To 100
-            Try
-                Using client As New Sockets.TcpClient("127.0.0.1", port)
-                End Using
-                Exit For
-            Catch ex As Sockets.SocketException
-                Threading.Thread.Sleep(100)
-            End Try
-        Next
         Global.GartaNia.ApplicationContext.CreateWebServerApplicationContext(url, url)
     End Sub
 

@@ -18,32 +18,10 @@ Public Class ImportTests
     Private ReadOnly _data As String
 
     Public Sub New()
-        Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
-        probe.Start()
-        Dim port = CType(probe.LocalEndpoint, IPEndPoint).Port
-        probe.Stop()
-        Dim serverDir = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(ImportTests).Assembly.Location), "..", "..", "..", "stubs", "GartaNiaServer"))
-        _data = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xml")
-        IO.File.Copy(Path.Combine(serverDir, "data.xml"), _data)
-        _server = New Process With {.StartInfo = New ProcessStartInfo("mono", $"""{Path.Combine(serverDir, "bin", "Debug", "GartaNiaServer.exe")}"" {port} ""{_data}""") With {
-            .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True}}
-        AddHandler _server.OutputDataReceived, Sub(s, e)
-                                                   SyncLock GetType(ImportTests)
-                                                       IO.File.AppendAllText(Path.Combine(Path.GetTempPath(), "ImportTests.server.log"), e.Data & vbLf)
-                                                   End SyncLock
-                                               End Sub
-        _server.Start()
-        _server.BeginOutputReadLine()
+        Dim port = ServerStandIn.FreePort()
+        _data = ServerStandIn.CopyData()
+        _server = ServerStandIn.Start(port, _data, ServerStandIn.LogTo("ImportTests.server.log"))
         Dim url = "http://127.0.0.1:" & port
-        For i = 1 To 100
-            Try
-                Using client As New Sockets.TcpClient("127.0.0.1", port)
-                End Using
-                Exit For
-            Catch ex As Sockets.SocketException
-                Threading.Thread.Sleep(100)
-            End Try
-        Next
         Global.GartaNia.ApplicationContext.CreateWebServerApplicationContext(url, url)
     End Sub
 

@@ -12,25 +12,9 @@ Public Class ServerTests
     Private ReadOnly _url As String
 
     Public Sub New()
-        Dim probe As New Sockets.TcpListener(IPAddress.Loopback, 0)
-        probe.Start()
-        Dim port = CType(probe.LocalEndpoint, IPEndPoint).Port
-        probe.Stop()
-        Dim serverDir = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(ServerTests).Assembly.Location), "..", "..", "..", "stubs", "GartaNiaServer"))
-        Dim data = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xml")
-        IO.File.Copy(Path.Combine(serverDir, "data.xml"), data)
-        _server = Process.Start(New ProcessStartInfo("mono", $"""{Path.Combine(serverDir, "bin", "Debug", "GartaNiaServer.exe")}"" {port} ""{data}""") With {
-            .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True})
+        Dim port = ServerStandIn.FreePort()
+        _server = ServerStandIn.Start(port, ServerStandIn.CopyData())
         _url = "http://127.0.0.1:" & port
-        For i = 1 To 100
-            Try
-                Using client As New Sockets.TcpClient("127.0.0.1", port)
-                End Using
-                Exit For
-            Catch ex As Sockets.SocketException
-                Threading.Thread.Sleep(100)
-            End Try
-        Next
         Global.GartaNia.ApplicationContext.CreateWebServerApplicationContext(_url, _url)
     End Sub
 
