@@ -114,11 +114,13 @@ End Namespace
 
 Namespace DevComponents.DotNetBar
 
-    ''' <summary>Applies the colour table of the global renderer again after it was changed.</summary>
+    ''' <summary>
+    ''' Applies the colour table of the global renderer to the controls after it was changed; the
+    ''' plain controls of this stand-in are not painted from it, so nothing is to be done (the table
+    ''' itself is not changed, so ColorTableChanged is not raised).
+    ''' </summary>
     Public NotInheritable Class RibbonPredefinedColorSchemes
         Public Shared Sub ApplyOffice2007ColorTable()
-            Dim r = TryCast(Rendering.GlobalManager.Renderer, Rendering.Office2007Renderer)
-            If r IsNot Nothing Then r.OnColorTableChanged()
         End Sub
     End Class
 

@@ -67,6 +67,11 @@ Public Class DataStore
         End Get
     End Property
 
+    ''' <summary>Every user of the data (without the accounts' password records).</summary>
+    Public Function FindUsers() As IEnumerable(Of XElement)
+        Return Accounts.Select(Function(a) a.Element("User")).Where(Function(u) u IsNot Nothing)
+    End Function
+
     Public Function FindUser(ByVal attributeName As String, ByVal value As String) As XElement
         Return Accounts.Select(Function(a) a.Element("User")).FirstOrDefault(Function(u) u IsNot Nothing AndAlso String.Equals(CStr(u.Attribute(attributeName)), value, StringComparison.OrdinalIgnoreCase))
     End Function

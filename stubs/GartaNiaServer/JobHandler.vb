@@ -159,6 +159,11 @@ Partial Public Class JobHandler
             Case "User_PasswordHistory_AlreadyUsed", "User_SetHomeDirectory"
                 Return RunCurrentUserJob(name, p, caller)
 
+            ' ---- the main window as it opens: users, pictures, post systems (JobHandler.Explorer.vb) ----
+            Case "User_LoadAll", "LoadThumbLinkedPictureByRecordId", "Load_DigitalPostSenderSystems_10716001", "LoadAllByUserId",
+                 "CustomSendTo_Command_LoadAllByCurrentUserId", "Search_Criteria_LoadByType"
+                Return RunExplorerJob(name, p, caller)
+
             ' ---- what the user may do on a record (JobHandler.Permission.vb) ----
             Case "LoadPermission"
                 Return RunPermissionJob(name, p, caller)
@@ -196,6 +201,8 @@ Partial Public Class JobHandler
                 Return id.ToString()
         End Select
 
+        Dim records As String = LoadAllRecords(name)
+        If records IsNot Nothing Then Return records
         Console.WriteLine("UNHANDLED JOB {0} params: {1}", name, String.Join(", ", p.Select(Function(kv) kv.Key & "=" & kv.Value)))
         Return ExceptionAnswer("NotImplementedException", String.Format("The GartaNia server stand-in does not serve the job {0}.", name), String.Empty)
     End Function

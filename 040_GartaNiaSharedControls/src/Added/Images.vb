@@ -13,7 +13,7 @@ Namespace Global.GartaNia.Client
         End Function
 
         ''' <summary>The image of a file with the given extension; see GetBitmap(image, resolution).</summary>
-        Public Shared Function GetBitmap(image As Fundamentals.Enums.Images, extension As String, resolution As Fundamentals.Enums.ImageResolution) As System.Drawing.Bitmap
+        Public Shared Function GetBitmap(image As Fundamentals.Enums.Images, extension As String, Optional resolution As Fundamentals.Enums.ImageResolution = Fundamentals.Enums.ImageResolution.r16x16) As System.Drawing.Bitmap
             Return GetBitmap(image, resolution)
         End Function
 

@@ -1481,8 +1481,18 @@ Partial Public Class License
   Private Shared _GetLicense As License = Nothing
   Private Shared _TypeCorrectLicenseKey As TypeCorrectLicenseKey = TypeCorrectLicenseKey.Unknown
   Private Shared _ErrorText As String = String.Empty
+  ''' <summary>
+  ''' Where the program keeps the licence that its own check accepted (its common layer sets it);
+  ''' GetLicense takes that licence before it reads the one the server holds.
+  ''' </summary>
+  Public Shared AcceptedLicense As Func(Of License)
+
   Public Shared Function GetLicense(ByVal provider As Model.Provider, ByRef typeCorrectLicenseKey As TypeCorrectLicenseKey, ByRef errorText As String) As License
     Dim fromCache As Boolean = False
+    If _GetLicense Is Nothing AndAlso AcceptedLicense IsNot Nothing Then
+      _GetLicense = AcceptedLicense()
+      If _GetLicense IsNot Nothing Then _TypeCorrectLicenseKey = TypeCorrectLicenseKey.IsCorrect
+    End If
     If _GetLicense Is Nothing Then
       If provider Is Nothing Then Throw New ArgumentNullException(NameOf(provider))
       Dim settingValue As Setting.Value = Setting.Value.GetValueNew(provider, Setting.SettingEnum.EncriptedLicense)

@@ -1,4 +1,4 @@
-Imports System.ComponentModel
+﻿Imports System.ComponentModel
 Imports GartaNia.AttributeMethods
 Imports GartaNia.Fundamentals.Enums
 
@@ -33,10 +33,11 @@ Partial Public Class Values
             Select Case setting
                 ' The web service timeouts are whole seconds; the provider reads them on every call,
                 ' so they must load with the other values (untyped, each read went back to the server).
-                Case SettingEnum.Identifier, SettingEnum.WebServiceTimeout, SettingEnum.DecupleWebServiceTimeoutSeconds
+                Case SettingEnum.Identifier, SettingEnum.WebServiceTimeout, SettingEnum.DecupleWebServiceTimeoutSeconds, SettingEnum.LicenseService_CountConcurentUsers_Invisible
                     Return SettingValueType.IntegerValue
                 Case SettingEnum.DNWE_ApplicationTitle, SettingEnum.DNWE_Additional_ApplicationTitle, SettingEnum.DNWE_Disable_Printing_Watermark,
-            SettingEnum.DNWE_Disable_Mailing_Watermark, SettingEnum.Disabled_DocumentMoving_Watermark_Watermark_String, SettingEnum.Setting45_LicenseKey
+            SettingEnum.DNWE_Disable_Mailing_Watermark, SettingEnum.Disabled_DocumentMoving_Watermark_Watermark_String, SettingEnum.Setting45_LicenseKey,
+            SettingEnum.EncriptedLicense, SettingEnum.LicenseService_LicenseKey
                     Return SettingValueType.StringValue
                 ' PasswordValue is not exempt in IsSettingMandatory, so every setting listed here
                 ' is mandatory. DNWE_IntegerValue_SAPERION_Password, further down, is the same.

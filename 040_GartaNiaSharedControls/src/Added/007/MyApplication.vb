@@ -39,21 +39,29 @@ Namespace Global.GartaNia.Client.Common
             End Get
         End Property
 
+        ''' <summary>The online licence once a check has it: read from the server at the first call, or accepted before.</summary>
+        Private Shared _License As Global.GartaNia.Fundamentals.Model.License.License
+
+        ''' <summary>The licence classes of the model (License.GetLicense) find the licence kept here.</summary>
+        Shared Sub New()
+            Global.GartaNia.Fundamentals.Model.License.License.AcceptedLicense = Function() _License
+        End Sub
+
         ''' <summary>
-        ''' The licence read from the server's licence key setting; Nothing where there is no key or
-        ''' it cannot be read (the callers then refuse to run).
+        ''' The licence read once from the server's licence key setting and kept; Nothing where there
+        ''' is no key or it cannot be read (the callers then refuse to run).
         ''' </summary>
         Public Shared ReadOnly Property License As Global.GartaNia.Fundamentals.Model.License.License
             Get
-                If Provider Is Nothing Then Return Nothing
+                If _License IsNot Nothing OrElse Provider Is Nothing Then Return _License
                 Try
                     Dim key As Global.GartaNia.Fundamentals.Model.Setting.Value = Global.GartaNia.Fundamentals.Model.Setting.Setting.LoadBySettingId(Provider, Global.GartaNia.Fundamentals.Model.Setting.SettingEnum.LicenseService_LicenseKey)
                     If key Is Nothing OrElse String.IsNullOrEmpty(key(Global.GartaNia.Fundamentals.Model.Setting.TypeSetting.UserSetting, False)) Then Return Nothing
-                    Return Global.GartaNia.Fundamentals.Model.Setting.Values.GetLicenseFromLicenseKey(Provider, key(Global.GartaNia.Fundamentals.Model.Setting.TypeSetting.UserSetting, False), Provider.LoggedUserUsed, False)
+                    _License = Global.GartaNia.Fundamentals.Model.Setting.Values.GetLicenseFromLicenseKey(Provider, key(Global.GartaNia.Fundamentals.Model.Setting.TypeSetting.UserSetting, False), Provider.LoggedUserUsed, False)
                 Catch ex As Exception
                     Trace.WriteLine("License: " & ex.Message)
-                    Return Nothing
                 End Try
+                Return _License
             End Get
         End Property
 

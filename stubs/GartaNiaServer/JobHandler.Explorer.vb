@@ -1,0 +1,52 @@
+' Stands in for the jobs of the GartaNia application server that the client's main window
+' (GartaNiaExplorer) sends while it opens: the users (for the user pickers and names), a record's
+' picture thumbnail (the user's own picture in the backstage), the digital post sender systems and
+' the user's preferences of every type and the user's own send-to commands and the
+' saved search criteria of a type.
+' Each answers from the data file; what the data holds none of is an empty list or no object.
+Partial Public Class JobHandler
+
+    ''' <summary>
+    ''' The client's jobs of the main window of RunJob's Select.
+    ''' </summary>
+    Private Function RunExplorerJob(ByVal name As String, ByVal p As Dictionary(Of String, String), ByVal caller As CallContext) As String
+        Select Case name
+            Case "User_LoadAll"
+                Return ListAnswer(_Data.FindUsers())
+            Case "LoadThumbLinkedPictureByRecordId"
+                Return ObjectAnswer(_Data.Records("LinkedPicture").FirstOrDefault(
+                    Function(r) CStr(r.Attribute("tableId")) = P_(p, "tableId") AndAlso CStr(r.Attribute("recordId")) = P_(p, "recordId")))
+            Case "Load_DigitalPostSenderSystems_10716001"
+                Return ListAnswer(_Data.Records("DigitalPostSenderSystem"))
+            Case "Search_Criteria_LoadByType"
+                Return ListAnswer(_Data.Records("SearchCriteria").Where(Function(r) CStr(r.Attribute("type")) = P_(p, "searchCriteriaType")))
+            Case "LoadAllByUserId"
+                Return DictionaryOfLists(_Data.Records("UserPreferences").Where(Function(r) CStr(r.Attribute("userId")) = P_(p, "userId")), "type", "UserPreferencesEnum")
+            Case "CustomSendTo_Command_LoadAllByCurrentUserId"
+                Dim user As XElement = _Data.FindUser("account", caller.UserName)
+                Return DictionaryOfLists(_Data.Records("CustomSendTo").Where(Function(r) user IsNot Nothing AndAlso CStr(r.Attribute("userId")) = CStr(user.Attribute("userId"))), "itemType", "ItemType")
+        End Select
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' The records as a dictionary of lists by the key attribute: one element (named after the key's
+    ''' enum) a key, its list in TValue, as GartaNiaDictionary.FromXmlStringNew reads it.
+    ''' </summary>
+    Private Shared Function DictionaryOfLists(ByVal records As IEnumerable(Of XElement), ByVal keyAttribute As String, ByVal keyName As String) As String
+        Return New XElement("dictionary", records.GroupBy(Function(r) CStr(r.Attribute(keyAttribute))).
+            Select(Function(g) New XElement(keyName, New XAttribute("TKey", g.Key), New XAttribute("TValue", ListAnswer(g))))).ToString(SaveOptions.DisableFormatting)
+    End Function
+
+    ''' <summary>
+    ''' A "load all" job that no case above serves (TaskTypeLoadAll, Currency_LoadAll,
+    ''' Group_Model_LoadAll ...): the records of that type in the data file, by the element name
+    ''' the job names; Nothing for any other job.
+    ''' </summary>
+    Private Function LoadAllRecords(ByVal name As String) As String
+        Dim match As Text.RegularExpressions.Match = Text.RegularExpressions.Regex.Match(name, "^(?:Load_)?([A-Za-z]+?)(?:_Model)?_?LoadAll$")
+        If Not match.Success Then Return Nothing
+        Return ListAnswer(_Data.Records(match.Groups(1).Value))
+    End Function
+
+End Class
