@@ -6,29 +6,35 @@ Imports GartaNia.Fundamentals.Model
 Imports GartaNia.Fundamentals.Model.Workflow
 Imports GartaNia.Workflow.Studio
 Imports GartaNia.Workflow.Studio.DesignerControl
+Imports GartaNia.Workflow.ActivitiesV1
+Imports GartaNia.SharedControls.UITypeEditors.ActivityDesigner
 
 ' The Workflow Studio's (007) jobs past its licence check: the workflow list of its main window, opening a
-' workflow in its designer and saving a new version, through the studio's own code and 009's WebService
-' provider, against the application-server stand-in (stubs/GartaNiaServer) started on a free port of
-' 127.0.0.1 with a copy of its data file (workflows 1 and 2 on documents, 3 on files).
+' workflow in its designer and saving a new version, and the edit dialogs of activities (040), through the
+' studio's own code and 009's WebService provider, against the application-server stand-in
+' (stubs/GartaNiaServer) started on a free port of 127.0.0.1 with a copy of its data file (workflows 1 and 2
+' on documents, 3 on files).
 Public Class StudioTests
     Implements IDisposable
 
     Private ReadOnly _server As Process
     Private ReadOnly _provider As Providers.WebService.Provider
+    Private ReadOnly _previousDialogsProvider As Providers.WebService.Provider = Global.GartaNia.SharedControls.My.Application.Provider
 
     Public Sub New()
         Dim port = ServerStandIn.FreePort()
         _server = ServerStandIn.Start(port, ServerStandIn.CopyData())
         Dim url = "http://127.0.0.1:" & port
         ' The studio's connection as its start (CreateProvider) makes it; what follows the licence check
-        ' calls My.MyApplication.Provider.
+        ' calls My.MyApplication.Provider, the activity dialogs (040) their My.Application.Provider.
         Global.GartaNia.ApplicationContext.CreateWebServerApplicationContext(url, String.Empty)
         _provider = Providers.WebService.Provider.Create(Session.WebServiceSession.Create(), "", "", False, False, False)
         Global.GartaNia.Workflow.Studio.My.MyApplication.Provider = _provider
+        Global.GartaNia.SharedControls.My.Application.Provider = _provider
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        Global.GartaNia.SharedControls.My.Application.Provider = _previousDialogsProvider
         If Not _server.HasExited Then _server.Kill()
     End Sub
 
@@ -118,6 +124,128 @@ Public Class StudioTests
                                                                End Sub)
         Assert.Equal("workflowId", ex.ParamName)
     End Sub
+
+    ' ---- the activity edit dialogs, opened on an activity's data as the designer opens them (the WPF
+    ' designer of 013 does not run under Mono: the tests hand the data to the dialog and back as its
+    ' designers do), the values saved with the version from the studio's designer window ----
+
+    <Fact>
+    Public Sub SqlActivityEditorTakesAConnectionOfTheServerAndTheQuery()
+        Dim workflow = Global.GartaNia.Fundamentals.Model.Workflow.Workflow.LoadById(_provider, 1, False)
+        Dim draft = Factory.CreateNewVersion(_provider, workflow)
+        Dim data As New ExecuteSqlActivityData With {.ConnectionString = "Server=127.0.0.1;Database=Old", .UseConnectionId = False}
+        Dim query As String
+        ' Its window does not open under Mono (its Load fills the query editor's menus through 040's
+        ' WorkflowSurface, made of WF3 types); the dialog made lists the server's saved connections.
+        Using dialog As New ExecuteSql(draft)
+            dialog.ConnectionString = data.ConnectionString
+            dialog.ConnectionId = data.ConnectionId
+            dialog.UseConnectionId = data.UseConnectionId
+            Find(Of CheckBox)(dialog, "NewConnectionCheckBoxX").Checked = True
+            Dim connections = Find(Of ComboBox)(dialog, "ConnectionsComboBoxEx")
+            connections.SelectedIndex = connections.FindStringExact("Customers")
+            Find(Of Global.GartaNia.SharedControls.SqlEditControl)(dialog, "SqlEditControl").SqlQueryText = "SELECT Name FROM Customer"
+            data.ConnectionString = dialog.ConnectionString
+            data.ConnectionId = dialog.ConnectionId
+            data.UseConnectionId = dialog.UseConnectionId
+            query = dialog.Query
+        End Using
+        SaveActivity(workflow, draft, "ReadCustomers", data, New XAttribute("Query", query))
+
+        Dim saved = LoadActivity(1, "ReadCustomers")
+        Dim savedData = DirectCast(ActivityData.Deserialize(CStr(saved.Attribute("DataSerialized"))), ExecuteSqlActivityData)
+        Assert.True(savedData.UseConnectionId)
+        Assert.Equal(2, savedData.ConnectionId)
+        Assert.Equal("SELECT Name FROM Customer", CStr(saved.Attribute("Query")))
+    End Sub
+
+    <Fact>
+    Public Sub SigningEditorKeepsTheStoredTypeAndSavesTheMessage()
+        Dim workflow = Global.GartaNia.Fundamentals.Model.Workflow.Workflow.LoadById(_provider, 1, False)
+        Dim draft = Factory.CreateNewVersion(_provider, workflow)
+        Dim data As New SignDocumentActivityData With {.SigningType = SigningEnums.SigningType.MitID, .MessageToSigner = "Please sign", .SignOneByOne = True}
+        Dim listed As Integer
+        Using dialog As New SignDocument(draft) With {.CheckNameDelegate = AddressOf NoOtherActivityHasName, .ActivityName = "SignLease"}
+            dialog.SignOneByOne = data.SignOneByOne
+            dialog.Message = data.MessageToSigner
+            dialog.SigningType = CType(data.SigningType, SigningEnums.SigningType)
+            Assert.Equal(DialogResult.OK, RunDialog(dialog, Sub()
+                                                                 listed = Find(Of ComboBox)(dialog, "SigningTypeComboBoxEx").Items.Count
+                                                                 Find(Of TextBox)(dialog, "MessageTextBoxX").Text = "Please sign the lease"
+                                                             End Sub))
+            data.SignOneByOne = dialog.SignOneByOne
+            data.MessageToSigner = dialog.Message
+            data.SigningType = CInt(dialog.SigningType)
+        End Using
+        ' No licence allows a signing type here; the stored type is still listed, and kept.
+        Assert.Equal(1, listed)
+        SaveActivity(workflow, draft, "SignLease", data)
+
+        Dim savedData = DirectCast(ActivityData.Deserialize(CStr(LoadActivity(1, "SignLease").Attribute("DataSerialized"))), SignDocumentActivityData)
+        Assert.Equal("Please sign the lease", savedData.MessageToSigner)
+        Assert.Equal(CInt(SigningEnums.SigningType.MitID), savedData.SigningType)
+        Assert.True(savedData.SignOneByOne)
+    End Sub
+
+    <Fact>
+    Public Sub AttachmentActivityDataIsSavedWithTheVersion()
+        Dim workflow = Global.GartaNia.Fundamentals.Model.Workflow.Workflow.LoadById(_provider, 1, False)
+        Dim draft = Factory.CreateNewVersion(_provider, workflow)
+        ' Its dialog cannot be made under Mono (its text editors hold WF3 types): the subtypes it lists and
+        ' the data as its OK fills it in, saved with the version.
+        Dim subtypes = Global.GartaNia.Fundamentals.Model.Workflow.AttachmentType.LoadAll(_provider).Select(Function(type) type.MimeSubType).ToArray()
+        Assert.Equal({"plain", "html", "xml"}, subtypes)
+        Dim data As New CreateAttachmentWithContentActivityData With {
+            .AttachmentName = "Minutes", .AttachmentContent = "Agreed", .FileName = "minutes.html", .AttachmentDescription = "Meeting minutes", .AttachmentMimeType = subtypes(1),
+            .AttachmentLocation = New WorkflowItemLocation With {.LocationType = WorkflowItemLocationType.Hardcoded, .HardcodedId = 1001, .HardcodedNodeType = NodeType.Document},
+            .AttachmentPublisher = New UITypeEditors.Common.PublisherInformation(Global.GartaNia.Fundamentals.Enums.Workflow.PublisherType.Initiator, Nothing, Nothing, Nothing)}
+        SaveActivity(workflow, draft, "AddMinutes", data)
+
+        Dim savedData = DirectCast(ActivityData.Deserialize(CStr(LoadActivity(1, "AddMinutes").Attribute("DataSerialized"))), CreateAttachmentWithContentActivityData)
+        Assert.Equal({"Minutes", "Agreed", "minutes.html", "Meeting minutes", "html"},
+                     {savedData.AttachmentName, savedData.AttachmentContent, savedData.FileName, savedData.AttachmentDescription, savedData.AttachmentMimeType})
+        Assert.Equal(1001, savedData.AttachmentLocation.HardcodedId)
+        Assert.Equal(Global.GartaNia.Fundamentals.Enums.Workflow.PublisherType.Initiator, savedData.AttachmentPublisher.PublisherType)
+    End Sub
+
+    ''' <summary>The only activity of the workflow: no other one has its name.</summary>
+    Private Shared Function NoOtherActivityHasName(name As String, ByRef usedName As String) As Boolean
+        Return False
+    End Function
+
+    ''' <summary>Shows the dialog; once it is shown, the user makes the changes of user and clicks OK.</summary>
+    Private Shared Function RunDialog(dialog As Form, user As Action) As DialogResult
+        AddHandler dialog.Shown, Sub()
+                                     user()
+                                     Find(Of Button)(dialog, "OkButtonX").PerformClick()
+                                     ' A dialog that refuses its values is closed, so that the test ends.
+                                     If dialog.DialogResult <> DialogResult.OK Then dialog.DialogResult = DialogResult.Cancel
+                                 End Sub
+        Return dialog.ShowDialog()
+    End Function
+
+    Private Shared Function Find(Of T As Control)(parent As Control, name As String) As T
+        Return DirectCast(parent.Controls.Find(name, True).Single(), T)
+    End Function
+
+    Private Shared ReadOnly XamlNamespace As XNamespace = "http://schemas.microsoft.com/winfx/2006/xaml"
+
+    ''' <summary>
+    ''' The activity added to the version's workflow as the designer keeps it (its name, and its data
+    ''' as 010's AtomicActivity holds it in DataSerialized), saved in the designer window.
+    ''' </summary>
+    Private Sub SaveActivity(workflow As Global.GartaNia.Fundamentals.Model.Workflow.Workflow, version As WorkflowVersion, name As String, data As IActivityData, ParamArray more As XAttribute())
+        Dim xoml = XElement.Parse(Text.Encoding.UTF8.GetString(version.XomlFile))
+        xoml.Add(New XElement(XName.Get(data.GetType().Name.Replace("Data", ""), "clr-namespace:GartaNia.Workflow.ActivitiesV1;Assembly=GartaNia.Workflow.ActivitiesV1"),
+                              New XAttribute(XamlNamespace + "Name", name), New XAttribute("DataSerialized", ActivityData.Serialize(data)), more))
+        SaveInDesigner(workflow, version, xoml.ToString())
+    End Sub
+
+    ''' <summary>The activity called name in the latest version of the workflow, as the server gives it back.</summary>
+    Private Function LoadActivity(workflowId As Integer, name As String) As XElement
+        Dim xoml = XElement.Parse(Text.Encoding.UTF8.GetString(WorkflowVersion.LoadLatestVersion(_provider, workflowId).XomlFile))
+        Return xoml.Elements().Single(Function(e) CStr(e.Attribute(XamlNamespace + "Name")) = name)
+    End Function
 
     ''' <summary>
     ''' The designer window on the version, the xoml typed into its editor, its Save button clicked.

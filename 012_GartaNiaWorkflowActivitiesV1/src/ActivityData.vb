@@ -14,6 +14,7 @@ Imports GartaNia
 <Serializable()>
 <KnownType(GetType(AssignTaxonomyActivityData))>
 <KnownType(GetType(CreateArchiveCabinetData))>
+<KnownType(GetType(CreateAttachmentWithContentActivityData))>
 <KnownType(GetType(CreateDepartmentData))>
 <KnownType(GetType(CreateDocumentFromTemplateActivityData))>
 <KnownType(GetType(CreateFileActivityData))>
@@ -225,6 +226,7 @@ Public Class ActivityData
         Dim knownTypes As Type() = New Type() {
             GetType(AssignTaxonomyActivityData),
             GetType(CreateArchiveCabinetData),
+            GetType(CreateAttachmentWithContentActivityData),
             GetType(CreateDepartmentData),
             GetType(CreateDocumentFromTemplateActivityData),
             GetType(CreateFileActivityData),
@@ -257,6 +259,7 @@ Public Class ActivityData
             {"ActivityData", GetType(ActivityData)},
             {"AssignTaxonomyActivityData", GetType(AssignTaxonomyActivityData)},
             {"CreateArchiveCabinetData", GetType(CreateArchiveCabinetData)},
+            {"CreateAttachmentWithContentActivityData", GetType(CreateAttachmentWithContentActivityData)},
             {"CreateDepartmentData", GetType(CreateDepartmentData)},
             {"CreateDocumentFromTemplateActivityData", GetType(CreateDocumentFromTemplateActivityData)},
             {"CreateFileActivityData", GetType(CreateFileActivityData)},

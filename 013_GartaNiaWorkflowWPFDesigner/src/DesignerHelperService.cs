@@ -75,9 +75,8 @@ namespace GartaNia.Workflow.WPFDesigner
             builder.AddCustomAttributes(typeof(GartaNia.Workflow.ActivitiesV2.CreateDepartmentActivity), new DesignerAttribute(typeof(GartaNia.Workflow.WPFDesigner.Designers.CreateDepartmentActivityDesigner)));
             builder.AddCustomAttributes(typeof(GartaNia.Workflow.ActivitiesV2.IfElseBranchActivity), new DesignerAttribute(typeof(GartaNia.Workflow.WPFDesigner.Designers.IfElseBranchActivityDesigner)));
             builder.AddCustomAttributes(typeof(GartaNia.Workflow.ActivitiesV2.IfElseActivity), new DesignerAttribute(typeof(GartaNia.Workflow.WPFDesigner.Designers.IfElseActivityDesigner)));
-            // Not registered while their designers are left out of the build (their edit dialogs are left out of 040).
-            // builder.AddCustomAttributes(typeof(GartaNia.Workflow.ActivitiesV2.ExecuteSqlActivity), new DesignerAttribute(typeof(GartaNia.Workflow.WPFDesigner.Designers.ExecuteSqlActivityDesigner)));
-            // builder.AddCustomAttributes(typeof(GartaNia.Workflow.ActivitiesV2.SignDocumentActivity), new DesignerAttribute(typeof(GartaNia.Workflow.WPFDesigner.Designers.SignDocumentActivityDesigner)));
+            builder.AddCustomAttributes(typeof(GartaNia.Workflow.ActivitiesV2.ExecuteSqlActivity), new DesignerAttribute(typeof(GartaNia.Workflow.WPFDesigner.Designers.ExecuteSqlActivityDesigner)));
+            builder.AddCustomAttributes(typeof(GartaNia.Workflow.ActivitiesV2.SignDocumentActivity), new DesignerAttribute(typeof(GartaNia.Workflow.WPFDesigner.Designers.SignDocumentActivityDesigner)));
             builder.AddCustomAttributes(typeof(GartaNia.Workflow.ActivitiesV2.AssignTaxonomyActivity), new DesignerAttribute(typeof(GartaNia.Workflow.WPFDesigner.Designers.AssignTaxonomyActivityDesigner)));
             builder.AddCustomAttributes(typeof(GartaNia.Workflow.ActivitiesV2.CreateCaseActivity), new DesignerAttribute(typeof(GartaNia.Workflow.WPFDesigner.Designers.CreateCaseActivityDesigner)));
             builder.AddCustomAttributes(typeof(GartaNia.Workflow.ActivitiesV2.CreateTaskActivity), new DesignerAttribute(typeof(GartaNia.Workflow.WPFDesigner.Designers.CreateTaskActivityDesigner)));

@@ -150,6 +150,10 @@ Partial Public Class JobHandler
                  "GetWorkflowVersionMethodListByWorkflowVersionId", "SaveWorkflowVersionMethod", "DeleteWorkflowVersionMethod"
                 Return RunWorkflowJob(name, p, caller)
 
+            ' ---- the activity edit dialogs: database connections, attachment types (JobHandler.ActivityEditors.vb) ----
+            Case "Load_DatabaseConnections_10611002", "Save_DatabaseConnection_10611001", "AttachmentType_LoadAll"
+                Return RunActivityEditorJob(name, p)
+
             ' ---- an import: content uploaded in packages, the documents made from it (JobHandler.Import.vb) ----
             Case "UploadDocumentContentPackageContent", "GetDocumentContentPackageContent", "DocumentImportCreateFromEmailAttachment",
                  "MetaForm_Field_Model_LoadResponsibleField", "GetPathPathElement", "SaveEmailDestinationLog", "GetAllOutlookExclusion", "DocumentType_LoadAll", "GetDocumentDirectionList", "LoadPreferencesByUserIdNew"

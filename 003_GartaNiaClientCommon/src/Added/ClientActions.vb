@@ -1,82 +1,9 @@
 ' The client's actions (new file, new file folder, edit document), icons, web-service request holder,
-' exception window and import limits that no file of the sources holds. Written from their callers
+' exception window and import limits that no file of the sources holds (the action runner and
+' ActionBase are in 040, whose ExecuteSql dialog names Action.OpenerType). Written from their callers
 ' in 003 (and 008, 015 where they share them): only the members they use.
 
 Namespace Global.GartaNia.Client.ActionModel
-    ''' <summary>
-    ''' Runs an action (ActionBase): New Action(item).Execute runs the job of item and leaves the
-    ''' id of what it made in item.ActionId.
-    ''' </summary>
-    Partial Public Class Action
-        Public Enum ActionType
-            None = 0
-            Create
-            Edit
-            Delete
-        End Enum
-
-        ''' <summary>
-        ''' Who started a job. Names that callers use for the same starter are other names of the
-        ''' same value (listed before the main name).
-        ''' </summary>
-        Public Enum OpenerType
-            UnDefined = 0 ' another name of None
-            unknown = 0 ' another name of None
-            [Default] = 0 ' another name of None
-            [Nothing] = 0 ' another name of None
-            None = 0
-            GUI
-            User
-            Tree
-            TreeView
-            GartaniaTreeView
-            FromTree
-            OUTree
-            Node
-            NodeSelector
-            Explorer
-            GartaNiaExplorer
-            MainExplorer
-            ExplorerListView
-            Grid
-            List
-            OUItem
-            OU
-            OUBrowser
-            PictureExplorer
-            ContactTree
-            ContactGroupExplorer
-            ContextMenu
-            Menu
-            MenuItem
-            Ribbon
-            RibbonButton
-            ToolBar
-            Panel
-            Dashboard
-            Desktop
-            AlertForm
-            DocumentOpener
-            Other
-        End Enum
-
-        Private ReadOnly _Item As ActionBase
-
-        Public Sub New()
-        End Sub
-
-        Public Sub New(item As ActionBase)
-            _Item = item
-        End Sub
-
-        ''' <summary>Runs the job of the item this action was made for; Cancel when there is none.</summary>
-        Public Function Execute() As System.Windows.Forms.DialogResult
-            If _Item Is Nothing Then Return System.Windows.Forms.DialogResult.Cancel
-            Return _Item.ExecuteJob()
-        End Function
-
-    End Class
-
     ''' <summary>
     ''' The file jobs: NewFile asks for the file type (NewFileDialog), opens the new file's form
     ''' under the node Id/Type and leaves the saved file's id in ActionId.
@@ -89,7 +16,7 @@ Namespace Global.GartaNia.Client.ActionModel
             Return New Global.GartaNia.Client.UserInterface.Designer.FileFormDesign(form, file, typeOpenForm, title)
         End Function
 
-        Protected Friend Overrides Function ExecuteJob() As System.Windows.Forms.DialogResult
+        Protected Overrides Function ExecuteJob() As System.Windows.Forms.DialogResult
             If Job <> Global.GartaNia.Fundamentals.Enums.Job.NewFile Then Return System.Windows.Forms.DialogResult.Cancel
             Dim provider As Global.GartaNia.Fundamentals.Model.Provider = Global.GartaNia.Client.Common.MyApplication.Provider
             Using dialog As New Global.GartaNia.Client.UI.Forms.File.NewFileDialog(Id, Type)
@@ -120,7 +47,7 @@ Namespace Global.GartaNia.Client.ActionModel
 
         Public Property CurrentFileFolder As Global.GartaNia.Fundamentals.Model.FileFolder
 
-        Protected Friend Overrides Function ExecuteJob() As System.Windows.Forms.DialogResult
+        Protected Overrides Function ExecuteJob() As System.Windows.Forms.DialogResult
             If Job <> Global.GartaNia.Fundamentals.Enums.Job.NewFileFolder Then Return System.Windows.Forms.DialogResult.Cancel
             Dim folder As Global.GartaNia.Fundamentals.Model.FileFolder = Global.GartaNia.Fundamentals.Model.FileFolder.Create(Global.GartaNia.Client.Common.MyApplication.Provider)
             folder.ParentId = Id

@@ -1,14 +1,6 @@
 ' The document jobs, permission cache and login flags that the Office add-in (014/015) calls and
 ' no file holds. Written from their callers, only the members they use.
 Namespace Global.GartaNia.Client.ActionModel
-    Partial Public Class ActionBase
-        ''' <summary>
-        ''' Set while a document's properties form must be opened again (after it closed to apply a
-        ''' change); the opener shows the form again and clears it.
-        ''' </summary>
-        Public Shared Property TempIsNeedToReopenProperties As Boolean
-    End Class
-
     Partial Public Class FileAction
         ''' <summary>The folder of the offline store (see OfflineStorage.OfflineRootPath).</summary>
         Public Shared ReadOnly Property OfflineFolderPath As String

@@ -7204,5 +7204,6 @@ Public Enum Job
     CreateNewTemplateDocument = 10725315
     RegisterDocumentToFileFromGallery = 10725316
     RetrieveReceipt = 10725317
+    AttachmentType_LoadAll = 10725318
 End Enum
 End Namespace

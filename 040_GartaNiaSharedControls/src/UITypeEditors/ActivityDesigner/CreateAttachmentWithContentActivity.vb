@@ -88,10 +88,10 @@ Public Class CreateAttachmentWithContentActivity
         Data.AttachmentContent = AttachmentContentEditor.TaggedText
         Data.AttachmentDescription = AttachmentDescriptionTextBox.Text
         Data.FileName = FileNameEditor.TaggedText
-        Data.LogEntryDefinitions = LogEntryDefinitionsEditor.GetValues
+        Data.ActivityLogEntries = LogEntryDefinitionsEditor.GetValues
 
-        ' Stores the selected combo item itself, or Nothing when no subtype is selected.
-        Data.AttachmentMimeType = MimeTypeComboBox.SelectedItem
+        ' Stores the text of the selected subtype, or Nothing when no subtype is selected.
+        Data.AttachmentMimeType = MimeTypeComboBox.SelectedItem?.ToString()
         Data.AttachmentLocation = AttachmentLocationSelector.GetSelectedLocation
 
         ' Only type and identifier come from the selector; the last two arguments are always
@@ -104,9 +104,9 @@ Public Class CreateAttachmentWithContentActivity
         AttachmentContentEditor.TaggedText = Data.AttachmentContent
         AttachmentDescriptionTextBox.Text = Data.AttachmentDescription
         FileNameEditor.TaggedText = Data.FileName
-        LogEntryDefinitionsEditor.SetValues(TableId.Document, Data.LogEntryDefinitions, WorkflowVersion)
+        LogEntryDefinitionsEditor.SetValues(TableId.Document, Data.ActivityLogEntries, WorkflowVersion)
 
-        MimeTypeComboBox.SelectedItem = Data.AttachmentMimeType
+        MimeTypeComboBox.SelectedIndex = MimeTypeComboBox.FindStringExact(Data.AttachmentMimeType)
         AttachmentLocationSelector.SetSelectedLocation(Data.AttachmentLocation)
         ' Data.AttachmentPublisher must not be Nothing here, or this line throws.
         PublisherSelector.SetPublisherInformation(Data.AttachmentPublisher.PublisherType, Data.AttachmentPublisher.PublisherIdentifier)
@@ -115,9 +115,9 @@ Public Class CreateAttachmentWithContentActivity
     Private Sub FillControls()
         AttachmentContentEditor.Multiline = True
 
-        Dim list = AttachmentType.LoadAll(My.Application.Provider)
+        Dim list = Model.Workflow.AttachmentType.LoadAll(My.Application.Provider)
         Dim myItems As New List(Of DevComponents.Editors.ComboItem)
-        For Each attType As AttachmentType In list
+        For Each attType As Model.Workflow.AttachmentType In list
             ' Each entry shows the MimeSubType text of one loaded attachment type.
             Dim combItem = New DevComponents.Editors.ComboItem(attType.MimeSubType)
             myItems.Add(combItem)
