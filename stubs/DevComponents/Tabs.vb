@@ -114,7 +114,7 @@ Namespace DevComponents.DotNetBar
                 If p.Parent Is Nothing Then Controls.Add(p)
                 Dim show = t Is _selected
                 If p.Visible <> show Then p.Visible = show
-                If show AndAlso p.Dock <> DockStyle.Fill Then
+                If show AndAlso (p.Dock <> DockStyle.Fill OrElse Controls.GetChildIndex(p) <> 0) Then
                     p.Dock = DockStyle.Fill
                     p.BringToFront()
                 End If
@@ -504,13 +504,16 @@ Namespace DevComponents.DotNetBar
             TitlePanel.Text = b.Text
         End Sub
 
-        ''' <summary>Shows the panel of the checked button only (panels may name their button later).</summary>
+        ''' <summary>
+        ''' Shows the panel of the checked button only (panels may name their button later); it fills
+        ''' the room between the title and the buttons (first in the docking order).
+        ''' </summary>
         Private Sub SyncPanels()
             If _checked Is Nothing Then Return
             For Each p In Controls.OfType(Of NavigationPanePanel)()
                 Dim show = p.ParentItem Is _checked
                 If p.Visible <> show Then p.Visible = show
-                If show AndAlso p.Dock <> DockStyle.Fill Then
+                If show AndAlso (p.Dock <> DockStyle.Fill OrElse Controls.GetChildIndex(p) <> 0) Then
                     p.Dock = DockStyle.Fill
                     p.BringToFront()
                 End If

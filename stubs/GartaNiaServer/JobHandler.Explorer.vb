@@ -2,7 +2,8 @@
 ' (GartaNiaExplorer) sends while it opens: the users (for the user pickers and names), a record's
 ' picture thumbnail (the user's own picture in the backstage), the digital post sender systems and
 ' the user's preferences of every type and the user's own send-to commands and the
-' saved search criteria of a type.
+' saved search criteria of a type; the feature tips a user has seen;
+' the count of the user's new alerts.
 ' Each answers from the data file; what the data holds none of is an empty list or no object.
 Partial Public Class JobHandler
 
@@ -18,6 +19,17 @@ Partial Public Class JobHandler
                     Function(r) CStr(r.Attribute("tableId")) = P_(p, "tableId") AndAlso CStr(r.Attribute("recordId")) = P_(p, "recordId")))
             Case "Load_DigitalPostSenderSystems_10716001"
                 Return ListAnswer(_Data.Records("DigitalPostSenderSystem"))
+            Case "Feature_LoadShownFeatures"
+                ' The tips (feature ads) the user has seen once: an Int32 element each.
+                Return New XElement("list", _Data.Records("ShownFeature").Where(Function(r) CStr(r.Attribute("account")) = caller.UserName).
+                    Select(Function(r) New XElement("Int32", CStr(r.Attribute("feature"))))).ToString(SaveOptions.DisableFormatting)
+            Case "Feature_MarkFeatureShown"
+                _Data.AddRecord(New XElement("ShownFeature", New XAttribute("account", caller.UserName), New XAttribute("feature", P_(p, "feature"))))
+                Return String.Empty
+            Case "AlertGetAlerts"
+                ' The number of the user's alerts that have fired and are not read yet.
+                Dim user As XElement = _Data.FindUser("account", caller.UserName)
+                Return _Data.Records("AlertNotification").Count(Function(r) user IsNot Nothing AndAlso CStr(r.Attribute("userId")) = CStr(user.Attribute("userId")) AndAlso CStr(r.Attribute("isRead")) <> "1").ToString()
             Case "Search_Criteria_LoadByType"
                 Return ListAnswer(_Data.Records("SearchCriteria").Where(Function(r) CStr(r.Attribute("type")) = P_(p, "searchCriteriaType")))
             Case "LoadAllByUserId"

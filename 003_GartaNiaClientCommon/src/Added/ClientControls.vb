@@ -505,6 +505,12 @@ Namespace Global.GartaNia.Client.UI.GartaniaTreeView
         Public Sub New()
             AddHandler AfterNodeSelect, Sub(sender As Object, e As DevComponents.AdvTree.AdvTreeNodeEventArgs) RaiseEvent PathChanged(Me, EventArgs.Empty)
         End Sub
+
+        ''' <summary>The tree shows the organisation's top level once it is on screen (its windows call no load).</summary>
+        Protected Overrides Sub OnHandleCreated(e As EventArgs)
+            MyBase.OnHandleCreated(e)
+            If Nodes.Count = 0 Then RefreshWholeTree()
+        End Sub
     End Class
 End Namespace
 

@@ -37,7 +37,7 @@ Partial Public Class Values
                     Return SettingValueType.IntegerValue
                 Case SettingEnum.DNWE_ApplicationTitle, SettingEnum.DNWE_Additional_ApplicationTitle, SettingEnum.DNWE_Disable_Printing_Watermark,
             SettingEnum.DNWE_Disable_Mailing_Watermark, SettingEnum.Disabled_DocumentMoving_Watermark_Watermark_String, SettingEnum.Setting45_LicenseKey,
-            SettingEnum.EncriptedLicense, SettingEnum.LicenseService_LicenseKey
+            SettingEnum.EncriptedLicense, SettingEnum.LicenseService_LicenseKey, SettingEnum.WatchFolderPath
                     Return SettingValueType.StringValue
                 ' PasswordValue is not exempt in IsSettingMandatory, so every setting listed here
                 ' is mandatory. DNWE_IntegerValue_SAPERION_Password, further down, is the same.

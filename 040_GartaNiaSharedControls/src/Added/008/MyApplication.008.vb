@@ -112,11 +112,16 @@ Namespace Global.GartaNia.Client.Common
         End Sub
 
         ''' <summary>
-        ''' Tells the user that the feature is not part of this installation's licence (next to the
-        ''' control that offers it).
+        ''' Shows the tip (feature ad, a balloon) on a feature the first time the user meets it, next to the
+        ''' control that offers it; the server keeps which tips the user has seen.
         ''' </summary>
         Public Shared Sub ShowFeatureAd(feature As Global.GartaNia.Fundamentals.Model.Feature.FeatureEnum, control As Object, owner As System.Windows.Forms.IWin32Window)
-            MsgBox(Global.GartaNia.Fundamentals.Label.GetLabel("@Feature_NotInLicense", feature.ToString()), MsgBoxStyle.Information, owner:=owner)
+            If Provider Is Nothing OrElse Not Global.GartaNia.Fundamentals.Model.Feature.Feature.NeedShowFeatureAd(Provider, feature) Then Return
+            Global.GartaNia.Fundamentals.Model.Feature.Feature.MarkFeatureShown(Provider, feature)
+            Dim near As System.Windows.Forms.IWin32Window = If(TryCast(control, System.Windows.Forms.Control), owner)
+            If near Is Nothing Then Return
+            Dim tip As New System.Windows.Forms.ToolTip() With {.IsBalloon = True, .ToolTipIcon = System.Windows.Forms.ToolTipIcon.Info}
+            tip.Show(Global.GartaNia.Fundamentals.Label.GetLabel("@Feature_" & feature.ToString()), near, 8000)
         End Sub
     End Class
 End Namespace
