@@ -3,7 +3,8 @@
 ' picture thumbnail (the user's own picture in the backstage), the digital post sender systems and
 ' the user's preferences of every type and the user's own send-to commands and the
 ' saved search criteria of a type; the feature tips a user has seen;
-' the count of the user's new alerts.
+' the count of the user's new alerts; the user's most recently used documents and files;
+' the global user-defined menu.
 ' Each answers from the data file; what the data holds none of is an empty list or no object.
 Partial Public Class JobHandler
 
@@ -30,6 +31,16 @@ Partial Public Class JobHandler
                 ' The number of the user's alerts that have fired and are not read yet.
                 Dim user As XElement = _Data.FindUser("account", caller.UserName)
                 Return _Data.Records("AlertNotification").Count(Function(r) user IsNot Nothing AndAlso CStr(r.Attribute("userId")) = CStr(user.Attribute("userId")) AndAlso CStr(r.Attribute("isRead")) <> "1").ToString()
+            Case "LoadMostRecentlyUsedDocumentsAndFiles", "LoadMostRecentlyUsedDocuments"
+                ' The user's most recently used documents and files, the newest first, as many of each as asked.
+                Dim user As XElement = _Data.FindUser("account", caller.UserName)
+                Dim used = _Data.Records("MostRecentlyUsed").Where(Function(r) user IsNot Nothing AndAlso CStr(r.Attribute("userId")) = CStr(user.Attribute("userId"))).
+                    OrderByDescending(Function(r) CStr(r.Attribute("used"))).ToList()
+                Dim isDocument As Func(Of XElement, Boolean) = Function(r) CStr(r.Attribute("nodeType")) = NODETYPE_DOCUMENT.ToString()
+                Dim files As Integer = If(p.ContainsKey("numberOfFiles"), CInt(p("numberOfFiles")), 0)
+                Return ListAnswer(used.Where(isDocument).Take(CInt(P_(p, "numberOfDocuments"))).Concat(used.Where(Function(r) Not isDocument(r)).Take(files)))
+            Case "UserDefinedMenu_LoadGlobalMenu"
+                Return ObjectAnswer(_Data.Records("UserDefinedMenu").FirstOrDefault(Function(r) CStr(r.Attribute("isGlobal")) = "1"))
             Case "Search_Criteria_LoadByType"
                 Return ListAnswer(_Data.Records("SearchCriteria").Where(Function(r) CStr(r.Attribute("type")) = P_(p, "searchCriteriaType")))
             Case "LoadAllByUserId"

@@ -37,6 +37,13 @@ Partial Public Class DropDownValueNew
     Public Overrides Sub Reload()
     End Sub
 
+    ''' <summary>The item chosen at the user's level (else the administrator's) as its number; 0 for none.</summary>
+    Public Overrides ReadOnly Property UserSetting As String
+        Get
+            Return CInt(Me(TypeSetting.UserSetting)).ToString(Globalization.CultureInfo.InvariantCulture)
+        End Get
+    End Property
+
     ''' <summary>
     ''' Shadows, so this indexed default property is reached only through a DropDownValueNew
     ''' reference. The argument picks the level and defaults to UserSetting. The getter returns

@@ -91,9 +91,13 @@ Namespace Model.Setting
 
 #Region " User value and diagnostics "
 
-        ''' <summary>The user's own value as stored (empty when the user set none).</summary>
-        Public ReadOnly Property UserSetting As String
+        ''' <summary>
+        ''' The value at the user's level as text: the user's own value, else the administrator's (the
+        ''' callers compare it with the items of the setting's value).
+        ''' </summary>
+        Public Overridable ReadOnly Property UserSetting As String
             Get
+                If String.IsNullOrEmpty(_ValueUserString) Then Return _ValueString
                 Return GetValueString(TypeSetting.UserSetting)
             End Get
         End Property
