@@ -18,16 +18,17 @@ Public Class StudioTests
     Implements IDisposable
 
     Private ReadOnly _server As Process
+    Private ReadOnly _url As String
     Private ReadOnly _provider As Providers.WebService.Provider
     Private ReadOnly _previousDialogsProvider As Providers.WebService.Provider = Global.GartaNia.SharedControls.My.Application.Provider
 
     Public Sub New()
         Dim port = ServerStandIn.FreePort()
         _server = ServerStandIn.Start(port, ServerStandIn.CopyData())
-        Dim url = "http://127.0.0.1:" & port
+        _url = "http://127.0.0.1:" & port
         ' The studio's connection as its start (CreateProvider) makes it; what follows the licence check
         ' calls My.MyApplication.Provider, the activity dialogs (040) their My.Application.Provider.
-        Global.GartaNia.ApplicationContext.CreateWebServerApplicationContext(url, String.Empty)
+        Global.GartaNia.ApplicationContext.CreateWebServerApplicationContext(_url, String.Empty)
         _provider = Providers.WebService.Provider.Create(Session.WebServiceSession.Create(), "", "", False, False, False)
         Global.GartaNia.Workflow.Studio.My.MyApplication.Provider = _provider
         Global.GartaNia.SharedControls.My.Application.Provider = _provider
@@ -37,6 +38,68 @@ Public Class StudioTests
         Global.GartaNia.SharedControls.My.Application.Provider = _previousDialogsProvider
         If Not _server.HasExited Then _server.Kill()
     End Sub
+
+    ' ---- the main window, behind the licence checks ----
+
+    ''' <summary>
+    ''' Begins behind the studio's licence checks as ../shared/try does: the licence object the checks would
+    ''' hand on is put where they leave it; then the start's own security log-on (it finds that licence and
+    ''' counts the concurrent users against it) and the main window, opened with the studio's /studio key, whose
+    ''' grid lists the stand-in's workflows of documents.
+    ''' </summary>
+    <Fact>
+    Public Sub MainWindowBehindTheLicenceChecksListsTheWorkflows()
+        Dim app = Global.GartaNia.Workflow.Studio.My.Application
+        Dim licenceFields = PutLicenceBehindTheChecks(app)
+        Dim previousSettingsProvider = Settings.SharedProvider
+        ' demo's connection, as the start's log-on (RecreateProvidersForUser) makes it once its login form has found
+        ' the user: to the custom server (the stand-in), the studio's login mode.
+        Dim user = Users.User.LoadByAccountAndDomain(_provider, "demo", "")
+        Global.GartaNia.ApplicationContext.CreateWebServerApplicationContext(String.Empty, _url)
+        Dim demo = Providers.WebService.Provider.Create(Session.WebServiceSession.Create(), user, "demo", "demo")
+        Global.GartaNia.Workflow.Studio.My.MyApplication.Provider = demo
+        Global.GartaNia.SharedControls.My.Application.Provider = demo
+        Settings.SharedProvider = demo
+        Try
+            app.GetType().GetMethod("SecurityLogin", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(app, Nothing)
+            Assert.True(app.SecurityLoginPerformed)
+            app.GetType().GetProperty("InternalCommandLine", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(app, Array.AsReadOnly({"/studio"}))
+            Using studio As New ManagementStudio()
+                studio.Show() : Application.DoEvents()
+                ' Each row paints the workflow item it is bound to.
+                Dim grid = Find(Of DataGridView)(studio, "CustomDataGridViewX")
+                Assert.Equal({"Contract approval (1)", "Invoice review (1)"},
+                             grid.Rows.Cast(Of DataGridViewRow)().Select(Function(row) DirectCast(row.DataBoundItem, WorkflowSearchResultItem).Name).ToArray())
+            End Using
+        Finally
+            Settings.SharedProvider = previousSettingsProvider
+            For Each field In licenceFields
+                field.SetValue(If(field.IsStatic, Nothing, app), Nothing)
+            Next
+            License.License.ClearGetLicense()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' The licence object made as ../shared/try/client-behind-licence.cs makes it, from the licence's XML form
+    ''' (every module, five concurrent and five created users, no key) through the License class's own
+    ''' constructor, put in each License field of the MyApplication classes; returns those fields.
+    ''' </summary>
+    Private Shared Function PutLicenceBehindTheChecks(app As Object) As Reflection.FieldInfo()
+        Dim modules = [Enum].GetValues(GetType(License.LicenseType)).Cast(Of Integer)().Distinct().Where(Function(id) id > 0).
+            Select(Function(id) $"<module id=""{id}"" count=""{If(id <= 2, 5, 0)}"" isCountModule=""{If(id <= 2, "true", "false")}"" />")
+        Dim xml = "<installation><license name=""Test"" dataBase=""data.xml"" dataBaseServerName=""127.0.0.1"" licenseExpire=""2030-12-31""><modules>" &
+            String.Concat(modules) & "</modules></license></installation>"
+        Dim licence = GetType(License.License).GetConstructors(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).
+            Single(Function(c) c.GetParameters().Length = 3).Invoke({xml, Nothing, Nothing})
+        Dim any = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public
+        Dim fields = {GetType(Global.GartaNia.Client.Common.MyApplication), app.GetType()}.SelectMany(Function(t) t.GetFields(any)).
+            Where(Function(f) f.FieldType Is GetType(License.License)).ToArray()
+        For Each field In fields
+            field.SetValue(If(field.IsStatic, Nothing, app), licence)
+        Next
+        Return fields
+    End Function
 
     ' ---- the three jobs ----
 
