@@ -1,4 +1,4 @@
-' Stands in for the permission job of the GartaNia application server that the client sends to learn
+' Stands in for the permission jobs of the GartaNia application server that the client sends to learn
 ' what the user may do on a record (a file, a file folder ...): the functions of the roles the data's
 ' AllowableUserPermission records give that user on that record (tableId, recordId), read from the
 ' roles' function lists (OrganizationalRole elements, the model's element form). A role given with
@@ -12,6 +12,11 @@ Partial Public Class JobHandler
         Select Case name
             Case "LoadPermission"
                 Return PermissionAnswer(UserFunctions(P_(p, "tableId"), P_(p, "recordId"), P_(p, "userId")))
+            Case "HasPermission"
+                ' Without a record (table 0) the function is asked of the general permissions, which
+                ' the client loads from table 165, record 1.
+                Dim general As Boolean = P_(p, "tableId") = "0"
+                Return UserFunctions(If(general, "165", P_(p, "tableId")), If(general, "1", P_(p, "recordId")), P_(p, "userId")).Contains(CInt(P_(p, "functionId"))).ToString()
         End Select
         Return Nothing
     End Function

@@ -171,7 +171,7 @@ Partial Public Class JobHandler
                 Return RunExplorerJob(name, p, caller)
 
             ' ---- what the user may do on a record (JobHandler.Permission.vb) ----
-            Case "LoadPermission"
+            Case "LoadPermission", "HasPermission"
                 Return RunPermissionJob(name, p, caller)
 
             ' ---- the Office add-in's save wizard: where a mail was filed before (JobHandler.ADD3.vb) ----

@@ -2,10 +2,12 @@
 ' no file holds. Written from their callers, only the members they use.
 Namespace Global.GartaNia.Client.ActionModel
     Partial Public Class FileAction
-        ''' <summary>The folder of the offline store (see OfflineStorage.OfflineRootPath).</summary>
+        ''' <summary>The folder of the offline store of this server instance (under OfflineStorage.OfflineRootPath).</summary>
         Public Shared ReadOnly Property OfflineFolderPath As String
             Get
-                Return Global.GartaNia.Fundamentals.Model.Providers.Offline.OfflineStorage.OfflineRootPath
+                ' The folder of this server instance, where OfflineStorage keeps its files too
+                ' (email and shared information); the programs' start creates it.
+                Return IO.Path.Combine(Global.GartaNia.Fundamentals.Model.Providers.Offline.OfflineStorage.OfflineRootPath, "GartaNia", Global.GartaNia.Fundamentals.Model.Providers.Offline.OfflineStorage.GartaNiaInstanceFromSettings)
             End Get
         End Property
     End Class

@@ -36,7 +36,7 @@ Partial Public Class Values
                 Case SettingEnum.Identifier, SettingEnum.WebServiceTimeout, SettingEnum.DecupleWebServiceTimeoutSeconds, SettingEnum.LicenseService_CountConcurentUsers_Invisible
                     Return SettingValueType.IntegerValue
                 ' The client's main window reads these as choices (recent items on a page, Outlook's power features).
-                Case SettingEnum.MaxNumberOfMRUOnPage, SettingEnum.UsePowerFeaturesInOutlook
+                Case SettingEnum.MaxNumberOfMRUOnPage, SettingEnum.UsePowerFeaturesInOutlook, SettingEnum.ADD_WEB_LOCATOR_WITH_CLIENT_SHORTCUT_IN_EMAIL
                     Return SettingValueType.DropDownValueNew
                 Case SettingEnum.DNWE_ApplicationTitle, SettingEnum.DNWE_Additional_ApplicationTitle, SettingEnum.DNWE_Disable_Printing_Watermark,
             SettingEnum.DNWE_Disable_Mailing_Watermark, SettingEnum.Disabled_DocumentMoving_Watermark_Watermark_String, SettingEnum.Setting45_LicenseKey,

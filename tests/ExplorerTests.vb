@@ -1,0 +1,139 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+
+' The client's main window (008, GartaNiaExplorer) behind its licence checks, begun as a try begins
+' behind them (../shared/try/README.md): the licence object made from the licence's XML form through
+' the License class's own constructor and put in each License field of the MyApplication classes,
+' then the client's own entry point, its login form answered as a person would (demo/demo), against
+' the application-server stand-in. It runs in a process of its own (this assembly's Main with
+' "explorer"): the program's start, application object and exception hooks stay for the process.
+Public Class ExplorerTests
+
+    <Fact>
+    Public Sub MainWindow_ShowsTheOrganisationTreeAndTheDocumentsOfASelectedFile()
+        Dim port = ServerStandIn.FreePort()
+        Dim server = ServerStandIn.Start(port, ServerStandIn.CopyData(), ServerStandIn.LogTo("ExplorerTests.server.log"))
+        Try
+            Dim output = ExplorerTry.RunInOwnProcess(port, "explorer")
+            Assert.Contains("tree: Example Ltd", output)
+            Assert.Contains("children of Example Ltd: Legal, Finance", output)
+            Assert.Contains("children of Finance: 2026-0002 Annual accounts", output)
+            Assert.Contains("documents of 2026-0002 Annual accounts: Balance sheet", output)
+        Finally
+            If Not server.HasExited Then server.Kill()
+        End Try
+    End Sub
+End Class
+
+''' <summary>
+''' The try of the client behind its licence checks, run by ExplorerTests in a process of its own: it
+''' prints what the main window's own controls show, a line each, and ends the process.
+''' </summary>
+Public Module ExplorerTry
+
+    Private ReadOnly ClientAssembly As Assembly = GetType(GartaNia.Client.ItemMoveHelper).Assembly
+    Private ReadOnly Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
+
+    <STAThread>
+    Public Function Main(args As String()) As Integer
+        If args.Length < 2 Then Return 1
+        Dim url = $"http://127.0.0.1:{args(1)}/GartaNia/GartaNiaWebServer/Service.asmx"
+        Dim settings = CType(ClientAssembly.GetType("GartaNia.Client.Settings", True).GetProperty("Default", Flags).GetValue(Nothing), Configuration.SettingsBase)
+        settings("GartaNiaServer") = url
+        settings("GartaNiaCustomServer") = url
+        PutLicenceBehindTheChecks()
+        Dim work As New Threading.Thread(Sub() Drive(args(0))) With {.IsBackground = True}
+        work.Start()
+        ClientAssembly.EntryPoint.Invoke(Nothing, New Object() {New String() {}})
+        Return 0
+    End Function
+
+    ''' <summary>Starts this assembly with the job on the stand-in's port; what it printed.</summary>
+    Public Function RunInOwnProcess(port As Integer, job As String) As String
+        Dim info As New ProcessStartInfo("mono", $"""{GetType(ExplorerTry).Assembly.Location}"" {job} {port}") With {
+            .UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = Path.GetDirectoryName(GetType(ExplorerTry).Assembly.Location)}
+        info.EnvironmentVariables("MONO_IOMAP") = "all"
+        Using child = Process.Start(info)
+            Dim output = child.StandardOutput.ReadToEndAsync()
+            If Not child.WaitForExit(300000) Then child.Kill()
+            Return output.Result
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' The licence object a check would hand on (every module, five concurrent and five created
+    ''' users), made from the licence's XML form by the License class's own constructor, in every
+    ''' License field of a MyApplication class.
+    ''' </summary>
+    Private Sub PutLicenceBehindTheChecks()
+        Dim licenceType = GetType(GartaNia.Fundamentals.Model.License.License)
+        Dim modules = String.Concat([Enum].GetValues(GetType(GartaNia.Fundamentals.Model.License.LicenseType)).Cast(Of Integer)().Distinct().Where(Function(id) id > 0).
+            Select(Function(id) $"<module id=""{id}"" count=""{If(id <= 2, 5, 0)}"" isCountModule=""{(id <= 2).ToString().ToLowerInvariant()}"" />"))
+        Dim xml = $"<installation><license name=""Test"" dataBase=""data.xml"" dataBaseServerName=""127.0.0.1"" licenseExpire=""2030-12-31""><modules>{modules}</modules></license></installation>"
+        Dim make = licenceType.GetConstructors(BindingFlags.Instance Or BindingFlags.NonPublic).First(Function(c) c.GetParameters().Length = 3)
+        Dim licence = make.Invoke(New Object() {xml, Nothing, Nothing})
+        Dim app = ClientAssembly.GetType("GartaNia.Client.My.MyProject", True).GetProperty("Application", Flags).GetValue(Nothing)
+        For Each type In {ClientAssembly, GetType(GartaNia.Client.Common.MyApplication).Assembly}.SelectMany(Function(a) LoadableTypes(a)).Where(Function(t) t.Name = "MyApplication")
+            For Each field In type.GetFields(Flags).Where(Function(f) f.FieldType Is licenceType AndAlso (f.IsStatic OrElse type.IsInstanceOfType(app)))
+                field.SetValue(If(field.IsStatic, Nothing, app), licence)
+            Next
+        Next
+    End Sub
+
+    Private Function LoadableTypes(assembly As Assembly) As IEnumerable(Of Type)
+        Try
+            Return assembly.GetTypes()
+        Catch ex As ReflectionTypeLoadException
+            Return ex.Types.Where(Function(t) t IsNot Nothing)
+        End Try
+    End Function
+
+    ''' <summary>Answers the login form, then reads the main window; prints a line for each finding.</summary>
+    Private Sub Drive(job As String)
+        Try
+            Dim login = WaitForForm("LoginForm")
+            login.Invoke(New MethodInvoker(Sub()
+                             CType(login.GetType().GetField("_AccountTextBox", Flags).GetValue(login), TextBox).Text = "demo"
+                             CType(login.GetType().GetField("_PasswordTextBox", Flags).GetValue(login), TextBox).Text = "demo"
+                             CType(login.AcceptButton, Button).PerformClick()
+                         End Sub))
+            Dim explorer = WaitForForm("GartaNiaExplorer")
+            Threading.Thread.Sleep(5000)
+            Dim tree As Object = explorer.GetType().GetProperty("OUTree", Flags).GetValue(explorer)
+            Dim root As Object = explorer.Invoke(New Func(Of Object)(Function() tree.Nodes(0)))
+            Console.WriteLine("tree: " & root.Text)
+            Dim finance As Object = ShowChildren(explorer, root, "Finance")
+            Dim file As Object = ShowChildren(explorer, finance, "2026-0002 Annual accounts")
+            explorer.Invoke(New MethodInvoker(Sub() tree.SelectedNode = file))
+            Threading.Thread.Sleep(5000)
+            Dim grid As Object = explorer.GetType().GetProperty("OUTreeExplorer", Flags).GetValue(explorer)
+            Console.WriteLine("documents of {0}: {1}", file.Text, explorer.Invoke(New Func(Of String)(Function() String.Join(", ", Enumerable.Range(0, CInt(grid.RowsCount)).Select(Function(i) CStr(grid.GetOuItemByRowIndex(i).Name))))))
+        Catch ex As Exception
+            Console.WriteLine("failed: " & ex.ToString())
+        End Try
+        Console.Out.Flush()
+        Environment.Exit(0)
+    End Sub
+
+    ''' <summary>Expands node in the tree, prints its children and returns the one named name.</summary>
+    Private Function ShowChildren(explorer As Form, node As Object, name As String) As Object
+        Dim children = CType(explorer.Invoke(New Func(Of List(Of Object))(Function()
+                                                                              node.Expand()
+                                                                              Return Enumerable.Range(0, CInt(node.Nodes.Count)).Select(Function(i) node.Nodes(i)).ToList()
+                                                                          End Function)), List(Of Object))
+        Console.WriteLine("children of {0}: {1}", node.Text, String.Join(", ", children.Select(Function(c) CStr(c.Text))))
+        Return children.First(Function(c) CStr(c.Text) = name)
+    End Function
+
+    ''' <summary>The open form of that class once it is shown; after three minutes the open forms are printed and the process ends.</summary>
+    Private Function WaitForForm(typeName As String) As Form
+        Dim stopAt = DateTime.Now.AddMinutes(3)
+        While DateTime.Now < stopAt
+            Dim found = Application.OpenForms.Cast(Of Form)().ToList().FirstOrDefault(Function(f) f.GetType().Name = typeName AndAlso f.Visible)
+            If found IsNot Nothing Then Return found
+            Threading.Thread.Sleep(500)
+        End While
+        Throw New TimeoutException($"No {typeName}; open: {String.Join(" | ", Application.OpenForms.Cast(Of Form)().Select(Function(f) f.GetType().Name & " " & f.Text))}")
+    End Function
+End Module
