@@ -58,6 +58,18 @@ Public Class FundamentalsModelTests
         Assert.True(GartaNia.Fundamentals.Enums.Convert.IsExistsEnumValue(GetType(Model.Setting.SettingDropDownItemNew), CLng(Model.Setting.SettingDropDownItemNew.Yes)))
     End Sub
 
+    ''' <summary>
+    ''' A list setting's default carries the item type its reader casts to, and a sending time's
+    ''' default is a zero span; neither has a value stored.
+    ''' </summary>
+    <Fact>
+    Public Sub ListAndTimeSettingsGetTheirReadersDefaults()
+        Dim columns = Model.Setting.Value.GetDefaultValue(Nothing, Model.Setting.SettingEnum.Explorer_ColumnLayoutFile)
+        Assert.Equal(0, Assert.IsType(Of Model.Setting.GartaNiaObjectListValue(Of Model.Explorers.ExplorerView))(columns)(Model.Setting.TypeSetting.AdminSetting))
+        Dim sendTime = Model.Setting.Value.GetDefaultValue(Nothing, Model.Setting.SettingEnum.NotificationService_SendTime)
+        Assert.Equal(TimeSpan.Zero, Assert.IsType(Of Model.Setting.TimeSpanValue)(sendTime)(Model.Setting.TypeSetting.AdminSetting))
+    End Sub
+
     Public Class Item
         Public Property Id As Integer
         Public Property Name As String

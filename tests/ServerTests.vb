@@ -3,7 +3,7 @@ Imports System.Net
 Imports GartaNia.Fundamentals.Enums
 Imports GartaNia.Fundamentals.Model
 
-' The client's log-in and explorer tree, through 009's own WebService provider, against the
+' The client's log-in, explorer tree and settings, through 009's own WebService provider, against the
 ' application-server stand-in (stubs/GartaNiaServer) started on a free port of 127.0.0.1.
 Public Class ServerTests
     Implements IDisposable
@@ -33,6 +33,24 @@ Public Class ServerTests
         Dim documents = Nodes.NodeBase.LoadTreeLevel(anonymous, 100, NodeType.File, NodeType.File, showDocuments:=True)
         Assert.Equal(2, documents.Count)
         Assert.Equal(2, DocumentVersion.LoadLatest(anonymous, 1000).MajorVersion)
+    End Sub
+
+    ''' <summary>
+    ''' The CVR register's address, account and password (703-705), stored nowhere yet: each loads
+    ''' as its default of the class the register's reader casts it to, is saved and reads back.
+    ''' </summary>
+    <Fact>
+    Public Sub CvrRegisterSettingsLoadSaveAndReadBack()
+        Dim provider = Providers.WebService.Provider.Create(Session.WebServiceSession.Create())
+        Assert.Null(Setting.Setting.LoadBySettingId(provider, Setting.SettingEnum.CVR_REST_API_URL))
+        Assert.Equal("", Assert.IsType(Of Setting.StringValue)(Setting.Value.GetDefaultValue(provider, Setting.SettingEnum.CVR_User_Name))(Setting.TypeSetting.AdminSetting))
+        Setting.Setting.SaveAdminSettingValue(provider, Setting.SettingEnum.CVR_REST_API_URL, "http://127.0.0.1:9/cvr")
+        Setting.Setting.SaveAdminSettingValue(provider, Setting.SettingEnum.CVR_User_Name, "register")
+        Setting.Setting.SaveAdminSettingValue(provider, Setting.SettingEnum.CVR_Password, "secret")
+        Dim url = Assert.IsType(Of Setting.StringValue)(Setting.Setting.LoadBySettingId(provider, Setting.SettingEnum.CVR_REST_API_URL))
+        Assert.Equal("http://127.0.0.1:9/cvr", url(Setting.TypeSetting.AdminSetting))
+        Assert.Equal("register", Assert.IsType(Of Setting.StringValue)(Setting.Setting.LoadBySettingId(provider, Setting.SettingEnum.CVR_User_Name))(Setting.TypeSetting.AdminSetting))
+        Assert.Equal("secret", Assert.IsType(Of Setting.PasswordValue)(Setting.Setting.LoadBySettingId(provider, Setting.SettingEnum.CVR_Password))(Setting.TypeSetting.AdminSetting))
     End Sub
 
 End Class

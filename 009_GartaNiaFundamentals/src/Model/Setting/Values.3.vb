@@ -55,6 +55,10 @@ Partial Public Class Values
                     result = New DropDownValueNew(provider, setting, strDefaultValue, String.Empty)
                 Case SettingValueType.BooleanValue
                     result = New BooleanValue(provider, setting, strDefaultValue, String.Empty)
+                Case SettingValueType.TimeSpanValue
+                    result = New TimeSpanValue(provider, setting, strDefaultValue, String.Empty)
+                Case SettingValueType.ColourValue
+                    result = New ColourValue(provider, setting, strDefaultValue, String.Empty)
                 Case SettingValueType.GartaniaObjectListValue
                     ' The list item type depends on the setting, not on the value type. A new
                     ' list-valued setting needs its own Case here, or it falls through to the
@@ -62,7 +66,9 @@ Partial Public Class Values
                     Select Case setting
                         Case SettingEnum.DocumentNumbering
                             result = New GartaNiaObjectListValue(Of NumberSeries)(provider, setting, strDefaultValue, String.Empty)
-                        Case SettingEnum.ProjectNumbering
+                        Case SettingEnum.ProjectNumbering,
+                         SettingEnum.NumberSeriesType_TemplateGUID,
+                         SettingEnum.NumberSeriesType_DefaultDocumentNumberSerieGUID
                             result = New GartaNiaObjectListValue(Of NumberSeries)(provider, setting, strDefaultValue, String.Empty)
 
                         Case SettingEnum.FirstPreSelectedDocumentType,
@@ -70,17 +76,29 @@ Partial Public Class Values
                          SettingEnum.DocumentTypes,
                          SettingEnum.InvoiceDocumentTypes,
                          SettingEnum.OCRHandlingRuleDocumentTypes,
-                         SettingEnum.ExternalSignatureDocumentTypes
+                         SettingEnum.ExternalSignatureDocumentTypes,
+                         SettingEnum.DocumentType_DefaultDocumentTypeGUID,
+                         SettingEnum.DocumentType_foreTelse,
+                         SettingEnum.DocumentType_handleCasesDocumentTypeGUIDs,
+                         SettingEnum.DocumentType_defaultAgendaTemplateEmailDocumentType,
+                         SettingEnum.DocumentType_ReportDocumentType_GUID,
+                         SettingEnum.DocumentType_DocumentRegistration_CheckInDocumentTypeGUID,
+                         SettingEnum.DictatingSettings_DefaultTypeTemplate,
+                         SettingEnum.SendToExplorer_DocumentTypeGUID
                             result = New GartaNiaObjectListValue(Of DocumentType)(provider, setting, strDefaultValue, String.Empty)
 
-                        Case SettingEnum.OriginCountry
+                        Case SettingEnum.OriginCountry, SettingEnum.Countries_AllCountries
                             result = New GartaNiaObjectListValue(Of Country)(provider, setting, strDefaultValue, String.Empty)
-                        Case SettingEnum.DefaultApplicationGroup
+                        Case SettingEnum.DefaultApplicationGroup, SettingEnum.OrganizationalRole_GUID
                             result = New GartaNiaObjectListValue(Of OrganizationalRole)(provider, setting, strDefaultValue, String.Empty)
                         Case SettingEnum.InvoiceDocumentTypeNumberSeries
                             result = New GartaNiaObjectListValue(Of DocumentType)(provider, setting, strDefaultValue, String.Empty)
 
-                        Case SettingEnum.DefaultLanguages
+                        Case SettingEnum.DefaultLanguages,
+                         SettingEnum.Language,
+                         SettingEnum.Setting39_Language,
+                         SettingEnum.Languages_foreTelse,
+                         SettingEnum.SigningLanguageId
                             result = New GartaNiaObjectListValue(Of Language)(provider, setting, strDefaultValue, String.Empty)
 
                         Case SettingEnum.PDFCreatorTempPrinterPorts,
@@ -98,11 +116,32 @@ Partial Public Class Values
                          SettingEnum.InvoiceRuleFieldSecondTop,
                          SettingEnum.DocumentTypeNumberSeriesArchiveDocument,
                          SettingEnum.SpecialInvoiceIntakeGroup,
-                         SettingEnum.RelatedCasesView
+                         SettingEnum.RelatedCasesView,
+                         SettingEnum.PublicAccess_PublicAccessFileType,
+                         SettingEnum.SagsstyringVisForAlleAfJuraenhed,
+                         SettingEnum.CultureInfo_DisplayName,
+                         SettingEnum.CultureInfo_LCID,
+                         SettingEnum.AgendaTemplate_SystemActions_ChangeDocument_ParentId,
+                         SettingEnum.AgendaTemplate_SystemActions_Default_ParentId,
+                         SettingEnum.AgendaTemplate_SystemActions_Meeting_ParentId,
+                         SettingEnum.AgendaTemplate_SystemActions_Regardless_ParentId,
+                         SettingEnum.AgendaTemplate_SystemActions_Sms_ParentId,
+                         SettingEnum.AgendaTemplate_SystemActions_ChangeDocument_ParentId_MS,
+                         SettingEnum.AgendaTemplate_SystemActions_Default_ParentId_MS,
+                         SettingEnum.AgendaTemplate_SystemActions_Meeting_ParentId_MS,
+                         SettingEnum.AgendaTemplate_SystemActions_Regardless_ParentId_MS,
+                         SettingEnum.Searching_ListView_FileTypeId,
+                         SettingEnum.Searching_ListView_DocumentTypeGUID,
+                         SettingEnum.ReportManagement_NumberSeriesReport_ReportGuid,
+                         SettingEnum.ReportManagement_NumberSeriesReport_ReportGuid_MS
                             result = New GartaNiaObjectListValue(Of PseudoTuple(Of Integer, String))(provider, setting, strDefaultValue, String.Empty)
 
                         Case SettingEnum.DefaultMetaFieldsToBeShownWhenReplaceDocument,
-                         SettingEnum.MetaFieldsToBeShownWhenReplaceDocument
+                         SettingEnum.MetaFieldsToBeShownWhenReplaceDocument,
+                         SettingEnum.CCRecipientContactPicker,
+                         SettingEnum.Agenda_TextFieldID,
+                         SettingEnum.Agenda_OnlyTextFieldID,
+                         SettingEnum.WebContentType_WebElement_HeadLine_FieldID
                             result = New GartaNiaObjectListValue(Of FieldInfo)(provider, setting, strDefaultValue, String.Empty)
 
                         Case SettingEnum.InvoiceCasesExplorerViews,
@@ -112,27 +151,69 @@ Partial Public Class Values
                          SettingEnum.EmailIntakeGroup,
                          SettingEnum.InvoiceDocumentExplorerViews,
                          SettingEnum.SpecialInvoiceIntakeView,
-                         SettingEnum.ExternalSignatureExplorerViews
+                         SettingEnum.ExternalSignatureExplorerViews,
+                         SettingEnum.DocumentMailListExplorerView,
+                         SettingEnum.Explorer_ColumnLayoutFolder,
+                         SettingEnum.Explorer_ColumnLayoutOU,
+                         SettingEnum.Explorer_ColumnLayoutFile,
+                         SettingEnum.Explorer_ColumnLayoutFolderEMail,
+                         SettingEnum.Explorer_ColumnLayoutFolderWinExplorer,
+                         SettingEnum.SubordinatedColumnViewLevel,
+                         SettingEnum.FileColumnViewLevel,
+                         SettingEnum.AccumulatedTasksColumnViewLevel,
+                         SettingEnum.UploadQueueColumnViewLevel,
+                         SettingEnum.AddressBook_ColumnView_For_MailList,
+                         SettingEnum.ColumnViewForAddressBook,
+                         SettingEnum.EmailFoldersDefault,
+                         SettingEnum.DocumentFoldersDefault,
+                         SettingEnum.OUVW_COLUMNS,
+                         SettingEnum.OUFLDRVW_COLUMNS,
+                         SettingEnum.FILEVW_COLUMNS,
+                         SettingEnum.MAILLISTVW_COLUMNS,
+                         SettingEnum.FileFolder_Emails_ColumnView,
+                         SettingEnum.FLDRVW_COLUMNS,
+                         SettingEnum.AB_SEARCH_COLUMNS,
+                         SettingEnum.searchingGridLastExplorerView,
+                         SettingEnum.externalSearchExplorerViewId,
+                         SettingEnum.recentFilesGridLastExplorerView,
+                         SettingEnum.recentDocumentsGridLastExplorerView,
+                         SettingEnum.addressbookGridlastExplorerView,
+                         SettingEnum.lastGlobalSearchExplorerViewId,
+                         SettingEnum.BookingCalendar_AllowedCustomViews,
+                         SettingEnum.DocumentExplorer_AllowedCustomViews_FolderType,
+                         SettingEnum.DocumentExplorer_AllowedCustomViews_Cases,
+                         SettingEnum.DocumentExplorer_AllowedCustomViews_Meetings,
+                         SettingEnum.GartaNia_NewSubMeeting,
+                         SettingEnum.BookingCalendar_AllowedCustomViews_Meetings,
+                         SettingEnum.GartaNia_DocumentListView_Notices,
+                         SettingEnum.AddressBook_AllowedCustomViews_Document,
+                         SettingEnum.RelatedProjectsInABView,
+                         SettingEnum.Document_ColumnViewForMailList
                             result = New GartaNiaObjectListValue(Of ExplorerView)(provider, setting, strDefaultValue, String.Empty)
 
-                        Case SettingEnum.Sites
+                        Case SettingEnum.Sites, SettingEnum.WebMasterPage
                             result = New GartaNiaObjectListValue(Of WebSite)(provider, setting, strDefaultValue, String.Empty)
 
-                        Case SettingEnum.SiteTheme
+                        Case SettingEnum.SiteTheme, SettingEnum.WebSiteTheme
                             result = New GartaNiaObjectListValue(Of WebSiteTheme)(provider, setting, strDefaultValue, String.Empty)
 
-                        Case SettingEnum.SiteThemeLayouts
+                        Case SettingEnum.SiteThemeLayouts, SettingEnum.WebThemeLayout
                             result = New GartaNiaObjectListValue(Of WebSiteThemeLayout)(provider, setting, strDefaultValue, String.Empty)
 
-                        Case SettingEnum.SiteThemeZoneTemplate
+                        Case SettingEnum.SiteThemeZoneTemplate, SettingEnum.WebContentTemplate
                             result = New GartaNiaObjectListValue(Of WebSiteZoneTemplate)(provider, setting, strDefaultValue, String.Empty)
 
-                        Case SettingEnum.StyleSheets
+                        Case SettingEnum.StyleSheets, SettingEnum.WebStyleSheet
                             result = New GartaNiaObjectListValue(Of WebStyleSheet)(provider, setting, strDefaultValue, String.Empty)
 
                         Case SettingEnum.ConnectedSigningMessageShowCriteriaIsSet,
-                         SettingEnum.ExternalSigningMessageShowCriteriaIsSet
+                         SettingEnum.ExternalSigningMessageShowCriteriaIsSet,
+                         SettingEnum.DictatorDefaultEmailCaseGui,
+                         SettingEnum.AgendaTemplate_Actions_EmailSending_DefaultEmailMessageGUID
                             result = New GartaNiaObjectListValue(Of SigningMessage)(provider, setting, strDefaultValue, String.Empty)
+
+                        Case SettingEnum.LicenseService_CurrentLanguage
+                            result = New GartaNiaObjectListValue(Of LicenseManager.LicenseLanguage)(provider, setting, strDefaultValue, String.Empty)
 
                         ' The report only runs for list-valued settings not listed above; result
                         ' is not assigned on this path.
@@ -166,9 +247,10 @@ Partial Public Class Values
                     ' differs between cultures and between calls.
                     result = System.Convert.ToString(DateTime.Now)
                 Case SettingValueType.IntegerValue,
-                 SettingValueType.DoubleValue
-                    ' Integers and doubles share the text "0", which parses as zero for either
-                    ' type.
+                 SettingValueType.DoubleValue,
+                 SettingValueType.ColourValue
+                    ' Integers, doubles and colours share the text "0", which parses as zero for
+                    ' each of them (a colour of 0 is transparent black).
                     result = "0"
                 Case SettingValueType.UrlValue,
                  SettingValueType.PasswordValue,
@@ -179,6 +261,8 @@ Partial Public Class Values
                     result = String.Empty
                 Case SettingValueType.DropDownValueNew
                     result = System.Convert.ToString(-1)
+                Case SettingValueType.TimeSpanValue
+                    result = TimeSpan.Zero.ToString()
                 Case SettingValueType.BooleanValue
                     ' Yes/no settings are stored as numeric text, with "0" as the default.
                     result = "0"
@@ -187,6 +271,26 @@ Partial Public Class Values
                     result = "0"
                 Case Else
                     Value.ProcessingUnknownValueTypeError(provider, enSettingValueType, "..\SettingEnum.vb, DefaultStringValue", setting)
+            End Select
+
+            ' The settings whose readers or constants name a default of their own: the package size
+            ' DocumentContent falls back to, the declared defaults, and the last checks, which their
+            ' readers count as never made while no date is stored.
+            Select Case setting
+                Case SettingEnum.DocumentPackageSizeInBytes
+                    result = "5000000"
+                Case SettingEnum.View_TreeView_Indentation
+                    result = DEFAULT_INDENT_IN_TREEVIEW.ToString()
+                Case SettingEnum.DocumentLinkGarretraTimeInMinutes
+                    result = DNWE_Document_GARRETRA_Link_Lifetime_DEFAULT.ToString()
+                Case SettingEnum.DefaultTemplateDesign
+                    result = DEFAULT_DESIGN_ID_FOR_TEMPLATE.ToString()
+                Case SettingEnum.SaveLogForDays
+                    result = DEFAULT_COUNTDAYS_OF_SAVE_LOG_MODULE.ToString()
+                Case SettingEnum.Settings_SystemMonitoring_LastDateTimeCheck,
+                 SettingEnum.Settings_SystemMonitoring_LastDateTimeCheckOfFreeDiskSpaceOnDocumentStore,
+                 SettingEnum.SystemService_LastExecutionChecklogTime
+                    result = String.Empty
             End Select
 
             Return result
