@@ -100,15 +100,15 @@ Public Module ExplorerTry
                          End Sub))
             Dim explorer = WaitForForm("GartaNiaExplorer")
             Threading.Thread.Sleep(5000)
-            Dim tree As Object = explorer.GetType().GetProperty("OUTree", Flags).GetValue(explorer)
-            Dim root As Object = explorer.Invoke(New Func(Of Object)(Function() tree.Nodes(0)))
+            Dim tree = CType(explorer.GetType().GetProperty("OUTree", Flags).GetValue(explorer), DevComponents.AdvTree.AdvTree)
+            Dim root = CType(explorer.Invoke(New Func(Of Object)(Function() tree.Nodes(0))), DevComponents.AdvTree.Node)
             Console.WriteLine("tree: " & root.Text)
-            Dim finance As Object = ShowChildren(explorer, root, "Finance")
-            Dim file As Object = ShowChildren(explorer, finance, "2026-0002 Annual accounts")
+            Dim finance = ShowChildren(explorer, root, "Finance")
+            Dim file = ShowChildren(explorer, finance, "2026-0002 Annual accounts")
             explorer.Invoke(New MethodInvoker(Sub() tree.SelectedNode = file))
             Threading.Thread.Sleep(5000)
             Dim grid As Object = explorer.GetType().GetProperty("OUTreeExplorer", Flags).GetValue(explorer)
-            Console.WriteLine("documents of {0}: {1}", file.Text, explorer.Invoke(New Func(Of String)(Function() String.Join(", ", Enumerable.Range(0, CInt(grid.RowsCount)).Select(Function(i) CStr(grid.GetOuItemByRowIndex(i).Name))))))
+            Console.WriteLine("documents of {0}: {1}", file.Text, explorer.Invoke(New Func(Of String)(Function() String.Join(", ", Enumerable.Range(0, CInt(grid.RowsCount)).Select(Function(i) CStr(grid.GetOuItemByRowIndex(i).ItemName))))))
         Catch ex As Exception
             Console.WriteLine("failed: " & ex.ToString())
         End Try
@@ -117,13 +117,13 @@ Public Module ExplorerTry
     End Sub
 
     ''' <summary>Expands node in the tree, prints its children and returns the one named name.</summary>
-    Private Function ShowChildren(explorer As Form, node As Object, name As String) As Object
-        Dim children = CType(explorer.Invoke(New Func(Of List(Of Object))(Function()
-                                                                              node.Expand()
-                                                                              Return Enumerable.Range(0, CInt(node.Nodes.Count)).Select(Function(i) node.Nodes(i)).ToList()
-                                                                          End Function)), List(Of Object))
-        Console.WriteLine("children of {0}: {1}", node.Text, String.Join(", ", children.Select(Function(c) CStr(c.Text))))
-        Return children.First(Function(c) CStr(c.Text) = name)
+    Private Function ShowChildren(explorer As Form, node As DevComponents.AdvTree.Node, name As String) As DevComponents.AdvTree.Node
+        Dim children = CType(explorer.Invoke(New Func(Of List(Of DevComponents.AdvTree.Node))(Function()
+                                                                                              node.Expand()
+                                                                                              Return node.Nodes.Cast(Of DevComponents.AdvTree.Node)().ToList()
+                                                                                          End Function)), List(Of DevComponents.AdvTree.Node))
+        Console.WriteLine("children of {0}: {1}", node.Text, String.Join(", ", children.Select(Function(c) c.Text)))
+        Return children.First(Function(c) c.Text = name)
     End Function
 
     ''' <summary>The open form of that class once it is shown; after three minutes the open forms are printed and the process ends.</summary>
@@ -134,6 +134,10 @@ Public Module ExplorerTry
             If found IsNot Nothing Then Return found
             Threading.Thread.Sleep(500)
         End While
-        Throw New TimeoutException($"No {typeName}; open: {String.Join(" | ", Application.OpenForms.Cast(Of Form)().Select(Function(f) f.GetType().Name & " " & f.Text))}")
+        Throw New TimeoutException($"No {typeName}; open: {String.Join(" | ", Application.OpenForms.Cast(Of Form)().Select(Function(f) f.GetType().Name & " " & f.Text & ": " & Texts(f)))}")
+    End Function
+
+    Private Function Texts(control As Control) As String
+        Return String.Join(" / ", control.Controls.Cast(Of Control)().Select(Function(c) (c.Text & " " & Texts(c)).Trim()).Where(Function(t) t.Length > 0))
     End Function
 End Module

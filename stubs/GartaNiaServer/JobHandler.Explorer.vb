@@ -27,10 +27,12 @@ Partial Public Class JobHandler
             Case "Feature_MarkFeatureShown"
                 _Data.AddRecord(New XElement("ShownFeature", New XAttribute("account", caller.UserName), New XAttribute("feature", P_(p, "feature"))))
                 Return String.Empty
-            Case "AlertGetAlerts"
-                ' The number of the user's alerts that have fired and are not read yet.
+            Case "AlertGetAlerts", "AlertGetActiveDesktopAlertsCount"
+                ' The number of the user's alerts that have fired and are not read yet (those shown
+                ' on the desktop only, for the desktop count).
                 Dim user As XElement = _Data.FindUser("account", caller.UserName)
-                Return _Data.Records("AlertNotification").Count(Function(r) user IsNot Nothing AndAlso CStr(r.Attribute("userId")) = CStr(user.Attribute("userId")) AndAlso CStr(r.Attribute("isRead")) <> "1").ToString()
+                Return _Data.Records("AlertNotification").Count(Function(r) user IsNot Nothing AndAlso CStr(r.Attribute("userId")) = CStr(user.Attribute("userId")) AndAlso CStr(r.Attribute("isRead")) <> "1" AndAlso
+                                                                    (name = "AlertGetAlerts" OrElse CStr(r.Attribute("isDesktop")) = "1")).ToString()
             Case "LoadMostRecentlyUsedDocumentsAndFiles", "LoadMostRecentlyUsedDocuments"
                 ' The user's most recently used documents and files, the newest first, as many of each as asked.
                 Dim user As XElement = _Data.FindUser("account", caller.UserName)

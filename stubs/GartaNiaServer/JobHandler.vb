@@ -166,9 +166,13 @@ Partial Public Class JobHandler
             ' ---- the main window as it opens: users, pictures, post systems (JobHandler.Explorer.vb) ----
             Case "User_LoadAll", "LoadThumbLinkedPictureByRecordId", "Load_DigitalPostSenderSystems_10716001", "LoadAllByUserId",
                  "CustomSendTo_Command_LoadAllByCurrentUserId", "Search_Criteria_LoadByType",
-                 "Feature_LoadShownFeatures", "Feature_MarkFeatureShown", "AlertGetAlerts",
+                 "Feature_LoadShownFeatures", "Feature_MarkFeatureShown", "AlertGetAlerts", "AlertGetActiveDesktopAlertsCount",
                  "LoadMostRecentlyUsedDocumentsAndFiles", "LoadMostRecentlyUsedDocuments", "UserDefinedMenu_LoadGlobalMenu"
                 Return RunExplorerJob(name, p, caller)
+
+            ' ---- the items of the explorer grid under a tree node (JobHandler.Items.vb) ----
+            Case "GetOrganizationHierachyByParent"
+                Return RunItemsJob(name, p, caller)
 
             ' ---- what the user may do on a record (JobHandler.Permission.vb) ----
             Case "LoadPermission", "HasPermission"

@@ -343,11 +343,22 @@ Namespace UserInterface.OU
         End Sub
 
         ''' <summary>
-        ''' Shows the rows of OUItemList again and tells the main window of the selection.
+        ''' Shows the rows of OUItemList again and tells the main window of the selection; with
+        ''' forceReload (the main window's "reload from the server") the items under Node are loaded
+        ''' from the server first.
         ''' </summary>
         Public Sub RefreshGrid(Optional reloadData As Boolean = False, Optional forceReload As Boolean = False,
                                Optional favouritesListFilter As Object = Nothing, Optional keepSelection As Boolean = False)
             Dim selection As List(Of Integer) = GetSelectedRowIndexlist()
+            If forceReload AndAlso Node IsNot Nothing AndAlso Common.MyApplication.Provider IsNot Nothing Then
+                Dim culture As Globalization.CultureInfo = Globalization.CultureInfo.CurrentCulture
+                Dim items = Fundamentals.Model.HierachyItems.Organization.OrganizationItem.LoadByParent(Common.MyApplication.Provider, Node.Id, Node.NodeType, ExplorerViewId, ExplorerViewId, 0, NodeType.Unknown,
+                    False, True, False, IsOpenedFromFavouriteTab, False, 0, ExplorerViewId, culture.DateTimeFormat.ShortDatePattern, culture.DateTimeFormat.ShortTimePattern, 0, 0, culture.Name)
+                OUItemList.Clear()
+                If items IsNot Nothing Then
+                    OUItemList.AddRange(items.Select(Function(item) OUItem.ConvertItemToOUItem(item, Resolution, ExplorerType, Nothing)))
+                End If
+            End If
             RefreshList()
             If keepSelection Then
                 SetSelectedRowIndexList(selection)

@@ -35,9 +35,6 @@ Partial Public Class Values
                 ' so they must load with the other values (untyped, each read went back to the server).
                 Case SettingEnum.Identifier, SettingEnum.WebServiceTimeout, SettingEnum.DecupleWebServiceTimeoutSeconds, SettingEnum.LicenseService_CountConcurentUsers_Invisible
                     Return SettingValueType.IntegerValue
-                ' The client's main window reads these as choices (recent items on a page, Outlook's power features).
-                Case SettingEnum.MaxNumberOfMRUOnPage, SettingEnum.UsePowerFeaturesInOutlook, SettingEnum.ADD_WEB_LOCATOR_WITH_CLIENT_SHORTCUT_IN_EMAIL
-                    Return SettingValueType.DropDownValueNew
                 Case SettingEnum.DNWE_ApplicationTitle, SettingEnum.DNWE_Additional_ApplicationTitle, SettingEnum.DNWE_Disable_Printing_Watermark,
             SettingEnum.DNWE_Disable_Mailing_Watermark, SettingEnum.Disabled_DocumentMoving_Watermark_Watermark_String, SettingEnum.Setting45_LicenseKey,
             SettingEnum.EncriptedLicense, SettingEnum.LicenseService_LicenseKey, SettingEnum.WatchFolderPath

@@ -1,0 +1,80 @@
+' Stands in for the job of the GartaNia application server that fills the client's explorer grid: the
+' items (organisation units and their folders, files, file folders, documents) under a parent of the
+' tree, each written as the HierarchyItem element the client's OrganizationItem.FromXml reads, from
+' the data file's tree nodes and the records of files and documents.
+Partial Public Class JobHandler
+
+    Private Const NO_DATE As String = "2026-01-01 00:00:00Z"
+
+    ''' <summary>
+    ''' The explorer item jobs of RunJob's Select.
+    ''' </summary>
+    Private Function RunItemsJob(ByVal name As String, ByVal p As Dictionary(Of String, String), ByVal caller As CallContext) As String
+        Select Case name
+            Case "GetOrganizationHierachyByParent"
+                Dim parentId As Integer = CInt(P_(p, "parentId"))
+                Dim parentType As Integer = CInt(P_(p, "parentType"))
+                Return ListAnswer(_Data.Nodes.Where(Function(n) IsChildOf(n, parentId, parentType)).Select(Function(n) HierarchyItem(n)).Where(Function(i) i IsNot Nothing))
+        End Select
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' The tree node as an explorer item (element named after its item class), with the dates and
+    ''' numbers of its record; Nothing for a kind of node the explorer does not list.
+    ''' </summary>
+    Private Function HierarchyItem(ByVal node As XElement) As XElement
+        Dim nodeType As String = CStr(node.Attribute("nodeType"))
+        Dim kind As String
+        Dim record As XElement = Nothing
+        Select Case nodeType
+            Case "1"
+                kind = "OrganizationalUnit"
+                record = _Data.FindRecord("OrganizationalUnit", "id", CStr(node.Attribute("id")))
+            Case "2"
+                kind = "OrganizationalUnitFolder"
+                record = _Data.FindRecord("OUFolder", "id", CStr(node.Attribute("id")))
+            Case "3"
+                kind = "File"
+                record = _Data.FindRecord("File", "id", CStr(node.Attribute("id")))
+            Case "4"
+                kind = "FileFolder"
+            Case NODETYPE_DOCUMENT.ToString()
+                kind = "Document"
+                record = _Data.FindRecord("Document", "id", CStr(node.Attribute("id")))
+            Case Else
+                Return Nothing
+        End Select
+        Dim item As New XElement(kind,
+            New XAttribute("id", CStr(node.Attribute("id"))), New XAttribute("type", nodeType), New XAttribute("displayName", CStr(node.Attribute("name"))),
+            New XAttribute("parentId", CStr(node.Attribute("parent"))), New XAttribute("parentType", CStr(node.Attribute("parentNodeType"))),
+            New XAttribute("created", Value(record, "created", NO_DATE)), New XAttribute("createdById", Value(record, "createdBy", "0")), New XAttribute("createdByName", Value(record, "createdByName", "")),
+            New XAttribute("lastEdited", Value(record, "lastEdited", NO_DATE)), New XAttribute("lastEditedById", Value(record, "lastEditedBy", "0")), New XAttribute("lastEditedByName", Value(record, "lastEditedByName", "")),
+            New XAttribute("deletedByName", ""))
+        Select Case kind
+            Case "OrganizationalUnit"
+                item.Add(New XAttribute("description", Value(record, "description", "")), New XAttribute("sorting", Value(record, "sorting", "0")))
+            Case "OrganizationalUnitFolder"
+                item.Add(New XAttribute("ouId", CStr(node.Attribute("OUID"))), New XAttribute("description", ""))
+            Case "File"
+                item.Add(New XAttribute("fileId", Value(record, "fileId", "0")), New XAttribute("title", Value(record, "title", CStr(node.Attribute("name")))),
+                         New XAttribute("number", Value(record, "number", "")), New XAttribute("summary", Value(record, "summary", "")),
+                         New XAttribute("fileTypeId", CStr(node.Attribute("fileTypeId"))), New XAttribute("statusId", Value(record, "status", "0")))
+            Case "FileFolder"
+                item.Add(New XAttribute("fileId", CStr(node.Attribute("FileID"))))
+            Case "Document"
+                item.Add(New XAttribute("fileId", CStr(node.Attribute("FileID"))), New XAttribute("extension", CStr(node.Attribute("extension"))),
+                         New XAttribute("documentTypeId", CStr(node.Attribute("documentTypeId"))), New XAttribute("documentUsageType", "0"),
+                         New XAttribute("majorVersion", CStr(node.Attribute("majorVersion"))), New XAttribute("minorVersion", CStr(node.Attribute("minorVersion"))),
+                         New XAttribute("number", Value(record, "number", "")), New XAttribute("checkedOutToId", CStr(node.Attribute("checkedoutto"))),
+                         New XAttribute("fileSize", CStr(node.Attribute("fileSize"))))
+        End Select
+        Return item
+    End Function
+
+    Private Shared Function Value(ByVal record As XElement, ByVal attributeName As String, ByVal missing As String) As String
+        If record Is Nothing OrElse record.Attribute(attributeName) Is Nothing Then Return missing
+        Return CStr(record.Attribute(attributeName))
+    End Function
+
+End Class
