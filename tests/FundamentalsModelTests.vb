@@ -58,6 +58,34 @@ Public Class FundamentalsModelTests
         Assert.True(GartaNia.Fundamentals.Enums.Convert.IsExistsEnumValue(GetType(Model.Setting.SettingDropDownItemNew), CLng(Model.Setting.SettingDropDownItemNew.Yes)))
     End Sub
 
+    ' The client's start (008 MyApplication) keeps a licence only when the licence check answers
+    ' Correct, and takes the check's corrupt answer as InvalidKey: the check's own answers for a
+    ' licence in its XML form (the concurrent-users module, not expired) and for a corrupt key.
+    <Fact>
+    Public Sub LicenceCheckAnswersInTheValuesTheClientStartCompares()
+        Dim xml = "<installation><license name=""Test"" dataBase=""db"" dataBaseServerName=""127.0.0.1"" licenseExpire=""2099-12-31"">" &
+                  "<modules><module id=""1"" count=""5"" isCountModule=""true"" /></modules></license></installation>"
+        Dim errorText As String = ""
+        Assert.Equal(Model.License.License.TypeCorrectLicenseKey.Correct, Model.License.License.IsCorrectLicenseKey(xml, errorText))
+        Assert.Equal(Model.License.License.TypeCorrectLicenseKey.InvalidKey, Model.License.License.IsCorrectLicenseKey("License is corrupted", errorText))
+    End Sub
+
+    ' The Office add-in's attach buttons take their captions from the attachment types' labels
+    ' (015 Engine.LoadLabelsFromGartaNia); a type without one throws.
+    <Fact>
+    Public Sub AttachmentTypesOfTheAddinButtonsHaveTheirLabels()
+        Assert.Equal(Global.GartaNia.Fundamentals.Label.GetLabel("@General_Document"), EnumValueToLabel.EnumValueToString(AttachmentType.Document))
+        Assert.Equal(Global.GartaNia.Fundamentals.Label.GetLabel("@General_DNOLink"), EnumValueToLabel.EnumValueToString(AttachmentType.DnoLink))
+        Assert.Equal(Global.GartaNia.Fundamentals.Label.GetLabel("@General_URLToDocument"), EnumValueToLabel.EnumValueToString(AttachmentType.UrlToDocument))
+    End Sub
+
+    ' The alert list groups alerts by date and heads each group with its period's label.
+    <Fact>
+    Public Sub AlertDatesGroupUnderALabelledPeriod()
+        Dim period = Global.GartaNia.Fundamentals.Functions.DateTime.DateToAlertListDatePeriod(Date.Now.AddYears(-2))
+        Assert.Equal(Global.GartaNia.Fundamentals.Label.GetLabel("@General_Earlier"), EnumValueToLabel.EnumValueToString(period))
+    End Sub
+
     Public Class Item
         Public Property Id As Integer
         Public Property Name As String

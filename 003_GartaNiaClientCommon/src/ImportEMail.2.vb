@@ -312,7 +312,7 @@ Partial Public Class ImportEMail
             ' return No until ForceEMailAttachmentsToBeArchivedSeparatelyReset clears it.
             If Not _ForceEMailAttachmentsToBeArchivedSeparately.HasValue Then
                 _ForceEMailAttachmentsToBeArchivedSeparately = SettingDropDownItemNew.No
-                _ForceEMailAttachmentsToBeArchivedSeparately = CType(Settings.AllSettings(SettingEnum.ForceEMailAttachmentsToBeArchivedSeparately).Value, DropDownValueNew).Value(TypeSetting.AdminSetting)
+                _ForceEMailAttachmentsToBeArchivedSeparately = CType(Settings.AllSettings(SettingEnum.Archiving_ForceEMailAttachmentsToBeArchivedSeparately).Value, DropDownValueNew).Value(TypeSetting.AdminSetting)
             End If
             Return _ForceEMailAttachmentsToBeArchivedSeparately.Value
         End Get

@@ -219,7 +219,7 @@ Public Class OutlookDocumentEmail
     ''' </summary>
     Private Shared ReadOnly Property NeedToCheckPDFPassword() As Boolean
         Get
-            Return DirectCast(Fundamentals.Model.Settings.AllSettings(Fundamentals.Model.Setting.SettingEnum.CheckPDFPassword).Value, Fundamentals.Model.Setting.DropDownValueNew).Value(Fundamentals.Model.Setting.TypeSetting.AdminSetting) = Fundamentals.Model.Setting.SettingDropDownItemNew.Yes
+            Return DirectCast(Fundamentals.Model.Settings.AllSettings(Fundamentals.Model.Setting.SettingEnum.PDF_Password_Check_At_Import).Value, Fundamentals.Model.Setting.DropDownValueNew).Value(Fundamentals.Model.Setting.TypeSetting.AdminSetting) = Fundamentals.Model.Setting.SettingDropDownItemNew.Yes
         End Get
     End Property
 

@@ -397,7 +397,7 @@ Friend Class AdministrationPanel
     ''' after permissions change.
     ''' </summary>
     Public Sub CheckExplorerViewButtonItem()
-        ExplorerViewButtonItem.Visible = CommonFunctions.GeneralPermission.HasPermission(Enums.Function.ExplorerView)
+        ExplorerViewButtonItem.Visible = CommonFunctions.GeneralPermission.HasPermission(Enums.Function.ExplorerView_View)
     End Sub
     ''' <summary>
     ''' Returns 1 as soon as one top-level item is visible; otherwise it hides the panel and its

@@ -25,6 +25,6 @@ Public Enum SystemLogType
     SigningMonitoringLicense = 17
     GartaniaSearchHost = 18
     ' Further members that callers use, numbered after the last value in order of first use.
-    WorkflowStudio = 19
+    WorkflowStudio = GartaNia_Workflow_Studio
     [Error] = 20
 End Enum

@@ -11,13 +11,13 @@ Partial Public Class JobHandler
     Private Function RunWorkflowJob(ByVal name As String, ByVal p As Dictionary(Of String, String), ByVal caller As CallContext) As String
         Select Case name
             ' ---- the definitions (deleted ones are not listed) ----
-            Case "WorkflowLoadAll"
+            Case "Workflow_LoadAll"
                 Return ListAnswer(Workflows())
-            Case "WorkflowLoadByTableId"
+            Case "Workflow_LoadByTableId"
                 Return ListAnswer(Workflows().Where(Function(w) CStr(w.Attribute("tableId")) = P_(p, "tableId")))
-            Case "WorkflowLoadById"
+            Case "Workflow_LoadById"
                 Return ObjectAnswer(_Data.FindRecord("Workflow", "workflowId", P_(p, "id")))
-            Case "WorkflowSave"
+            Case "Workflow_Save"
                 Return SaveWorkflow(FirstObject(P_(p, "workflow")), caller).ToString()
 
             ' ---- versions, newest (highest version number) first ----

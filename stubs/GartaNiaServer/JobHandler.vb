@@ -37,7 +37,8 @@ Partial Public Class JobHandler
         Dim response As New XElement("response")
         For Each part As String In jobs.Split(New Char() {";"c}, StringSplitOptions.RemoveEmptyEntries)
             Dim job As Integer = CInt(part)
-            Dim name As String = JobName(job)
+            ' The client names the elements as its Job.ToString gives them.
+            Dim name As String = If([Enum].GetName(GetType(Job), job), part)
             Dim parameters As XElement = root.Element(name)
             response.Add(New XElement(name, Run(job, If(parameters Is Nothing, String.Empty, parameters.Value), caller)))
         Next
@@ -65,8 +66,24 @@ Partial Public Class JobHandler
         Return answer
     End Function
 
+    Private Shared _JobNames As Dictionary(Of Integer, String)
+
+    ''' <summary>
+    ''' The job's name as first declared. Where a caller's name is joined to the job it stands for,
+    ''' both names share the number, and [Enum].GetName may give either; the declared job's name is
+    ''' the one the Select of RunJob serves.
+    ''' </summary>
     Private Shared Function JobName(ByVal job As Integer) As String
-        Return If([Enum].GetName(GetType(Job), job), job.ToString())
+        If _JobNames Is Nothing Then
+            Dim names As New Dictionary(Of Integer, String)
+            For Each field As Reflection.FieldInfo In GetType(Job).GetFields(Reflection.BindingFlags.Public Or Reflection.BindingFlags.Static)
+                Dim value As Integer = CInt(field.GetValue(Nothing))
+                If Not names.ContainsKey(value) Then names.Add(value, field.Name)
+            Next
+            _JobNames = names
+        End If
+        Dim name As String = Nothing
+        Return If(_JobNames.TryGetValue(job, name), name, job.ToString())
     End Function
 
     ''' <summary>
@@ -135,7 +152,7 @@ Partial Public Class JobHandler
                 Return ListAnswer(_Data.Records("FileType"))
             Case "LocalizationLabelLoadAll"
                 Return ListAnswer(_Data.Records("Label"))
-            Case "ModificationLogLoadAll"
+            Case "ModificationLog_LoadAll"
                 Return ListAnswer(_Data.Records("ModificationLog"))
             Case "LoadAllView"
                 Return ListAnswer(_Data.Records("View"))
@@ -143,7 +160,7 @@ Partial Public Class JobHandler
                 Return ListAnswer(_Data.Records("Field"))
 
             ' ---- workflows, their versions and the versions' properties and methods (JobHandler.Workflow.vb) ----
-            Case "WorkflowLoadAll", "WorkflowLoadByTableId", "WorkflowLoadById", "WorkflowSave",
+            Case "Workflow_LoadAll", "Workflow_LoadByTableId", "Workflow_LoadById", "Workflow_Save",
                  "GetWorkflowVersionsByWorkflowId", "GetLatestWorkflowVersionByIdWorkflowId", "GetLatestWorkflowPublishVersionByIdWorkflowId",
                  "GetWorkflowVersionById", "SaveWorkflowVersion",
                  "WorkflowVersionProperty_LoadByWrokflowVersion", "WorkflowVersionProperty_Save", "WorkflowVersionProperty_Delete",
@@ -187,7 +204,7 @@ Partial Public Class JobHandler
                 Return String.Empty
 
             ' ---- the client's exception log ----
-            Case "LogExceptionSave"
+            Case "LogException_Save"
                 Dim entry As XElement = FirstObject(P_(p, "logException"))
                 Dim id As Integer = _Data.Records(entry.Name.LocalName).Count() + 1
                 entry.SetAttributeValue("id", id)

@@ -18,7 +18,7 @@ Public Class ArchiveDocument
     Private Shared ReadOnly Property UniqueDocumentTitlesSetting() As Setting.SettingDropDownItemNew
         Get
             If CInt(_UniqueDocumentTitlesSetting) = -1 Then
-                _UniqueDocumentTitlesSetting = CType(Settings.AllSettings(Setting.SettingEnum.KeyUniqueDocumentTitles).Value, Setting.DropDownValueNew).Value(Setting.TypeSetting.AdminSetting)
+                _UniqueDocumentTitlesSetting = CType(Settings.AllSettings(Setting.SettingEnum.UniqueDocumentTitles).Value, Setting.DropDownValueNew).Value(Setting.TypeSetting.AdminSetting)
             End If
             Return _UniqueDocumentTitlesSetting
         End Get

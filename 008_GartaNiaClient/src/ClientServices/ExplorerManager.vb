@@ -1013,7 +1013,7 @@ Namespace ClientServices
                         ' The containing file is checked before the document itself. A user who
                         ' cannot view the file's properties is stopped even if the document alone
                         ' would be visible.
-                        If Not Client.CommonFunctions.FilePermission(doc.FileId).HasPermission(Fundamentals.Enums.Function.FileViewProperty) Then
+                        If Not Client.CommonFunctions.FilePermission(doc.FileId).HasPermission(Fundamentals.Enums.Function.File_ViewProperties) Then
                             GartaNia.Client.Common.MyApplication.MsgBox(Client.Label.GetLabel("@GartaNiaExplorer_NoPermissionViewFileOrDepartment"), MsgBoxStyle.Information, Client.Label.GetLabel("@General_GartaNia"), parentForm, "")
                             Exit Sub
                         End If
@@ -1022,7 +1022,7 @@ Namespace ClientServices
                         ' not the one that check reads.
                         LocateOUItem_ReloadDocumentPermissions(doc, locatePrameters)
 
-                        If Not Client.CommonFunctions.DocumentPermission(doc.Id).HasPermission(Fundamentals.Enums.Function.DocumentViewProperty) Then
+                        If Not Client.CommonFunctions.DocumentPermission(doc.Id).HasPermission(Fundamentals.Enums.Function.Document_ViewProperties) Then
                             Client.Common.MyApplication.MsgBox(Client.Label.GetLabel("@Document_NoPermissionForViewDocument"), MsgBoxStyle.Information, Client.Label.GetLabel("@General_GartaNia"), parentForm, "")
                             Exit Sub
                         End If
@@ -1042,7 +1042,7 @@ Namespace ClientServices
                 Case Fundamentals.Enums.NodeType.File, Fundamentals.Enums.NodeType.FileShortcut
                     ' Files are checked by permission only, with no load. The same id is used for
                     ' both the check and the locate.
-                    If Not Client.CommonFunctions.FilePermission(itemId).HasPermission(Fundamentals.Enums.Function.FileViewProperty) Then
+                    If Not Client.CommonFunctions.FilePermission(itemId).HasPermission(Fundamentals.Enums.Function.File_ViewProperties) Then
                         GartaNia.Client.Common.MyApplication.MsgBox(Client.Label.GetLabel("@General_NoPermissionsViewFile"), MsgBoxStyle.Information, Client.Label.GetLabel("@General_GartaNia"), parentForm, "")
                     Else
                         GartaNia.Client.Common.MyApplication.ExplorerManager.LocateItem(Fundamentals.Enums.NodeType.File, itemId, True, -1, locateObjectnWirtualNodeIfPathNotExist)
@@ -1055,7 +1055,7 @@ Namespace ClientServices
                     If fileFolder Is Nothing Then
                         GartaNia.Client.Common.MyApplication.MsgBox(Client.Label.GetLabel("@General_FileFolderNotFound"), MsgBoxStyle.Information, Client.Label.GetLabel("@General_GartaNia"), parentForm, "")
                     Else
-                        If Not Client.CommonFunctions.FileFolderPermission(fileFolder.Id).HasPermission(Fundamentals.Enums.Function.FileFolderViewProperty) Then
+                        If Not Client.CommonFunctions.FileFolderPermission(fileFolder.Id).HasPermission(Fundamentals.Enums.Function.File_ViewFolderProperties) Then
                             GartaNia.Client.Common.MyApplication.MsgBox(Client.Label.GetLabel("@General_NoPermissionsToViewFileFolder"), MsgBoxStyle.Information, Client.Label.GetLabel("@General_GartaNia"), parentForm, "")
                         Else
                             GartaNia.Client.Common.MyApplication.ExplorerManager.LocateItem(Fundamentals.Enums.NodeType.FileFolder, itemId, True, -1, locateObjectnWirtualNodeIfPathNotExist)

@@ -23,7 +23,7 @@ Namespace My
             Try
                 clientVersionStr = System.Diagnostics.FileVersionInfo.GetVersionInfo(System.Reflection.Assembly.GetExecutingAssembly.Location).ProductVersion
 
-                settingDatabaseVersionStr = GartaNia.Fundamentals.Model.Settings.AllSettings(GartaNia.Fundamentals.Model.Setting.SettingEnum.Setting_CheckVersion_Database).Value.ValueString(GartaNia.Fundamentals.Model.Setting.TypeSetting.EffectiveValue, False)
+                settingDatabaseVersionStr = GartaNia.Fundamentals.Model.Settings.AllSettings(GartaNia.Fundamentals.Model.Setting.SettingEnum.CheckVersion_Database).Value.ValueString(GartaNia.Fundamentals.Model.Setting.TypeSetting.EffectiveValue, False)
 
 
                 Dim strRegex As String = "^\d+\.\d+\.\d+\.\d+$"
@@ -71,7 +71,7 @@ Namespace My
                         Or resultStoreVersionNew = GartaNia.Fundamentals.Model.License.ResultOfStoreVersion.InstallationDateExpired _
                         Or resultStoreVersionNew = GartaNia.Fundamentals.Model.License.ResultOfStoreVersion.NoUpdateNeeded Then
                         Try
-                            Dim setting_CheckVersion_Database_StringValue As GartaNia.Fundamentals.Model.Setting.StringValue = CType(GartaNia.Fundamentals.Model.Setting.Value.GetValueNew(provider, GartaNia.Fundamentals.Model.Setting.SettingEnum.Setting_CheckVersion_Database), GartaNia.Fundamentals.Model.Setting.StringValue)
+                            Dim setting_CheckVersion_Database_StringValue As GartaNia.Fundamentals.Model.Setting.StringValue = CType(GartaNia.Fundamentals.Model.Setting.Value.GetValueNew(provider, GartaNia.Fundamentals.Model.Setting.SettingEnum.CheckVersion_Database), GartaNia.Fundamentals.Model.Setting.StringValue)
                             setting_CheckVersion_Database_StringValue.Value(GartaNia.Fundamentals.Model.Setting.TypeSetting.ActualValue) = clientVersionStr
                             provider.Setting.Save(setting_CheckVersion_Database_StringValue)
                         Catch ex4 As Exception

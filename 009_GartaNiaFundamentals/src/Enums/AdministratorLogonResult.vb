@@ -9,10 +9,10 @@ Public Enum AdministratorLogonResult As Integer
     PasswordAlreadyExist = 3
     PasswordNotSet = 4
     ' Further members that callers use, numbered after the last value in order of first use.
-    Admin = 5
+    Admin = LogonOK
     ' Further members that callers use, numbered after the last value in order of first use.
-    AdministratorPasswordNotSet = 6
-    WrongAdminPassword = 7
-    AdministratorPasswordSet = 8
+    AdministratorPasswordNotSet = PasswordNotSet
+    WrongAdminPassword = WrongPassword
+    AdministratorPasswordSet = PasswordAlreadyExist
 End Enum
 End Namespace

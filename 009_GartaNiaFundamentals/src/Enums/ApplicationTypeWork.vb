@@ -8,10 +8,10 @@ Public Enum ApplicationTypeWork
     OnLine = 0
     OffLine = 1
     ' Further members that callers use, numbered after the last value in order of first use.
-    GartaniaClient = 2
+    GartaniaClient = OnLine
     WebAddin = 3
-    DesktopClient = 4
-    WorkOffline = 5
+    DesktopClient = OnLine
+    WorkOffline = OffLine
     Portable = 6
 End Enum
 End Namespace

@@ -8,7 +8,7 @@ Public Enum CallerSource
     WebService = 3
     UserInterface = 4
     ' Further members that callers use, numbered after the last value in order of first use.
-    GUI = 5
-    User = 6
+    GUI = UserInterface
+    User = UserInterface
 End Enum
 End Namespace

@@ -8,7 +8,7 @@ Public Enum DocumentTypeUsage
     Agenda = 1
     ' Further members that callers use, numbered after the last value in order of first use.
     FileSign = 2
-    Normal = 3
-    Regular = 4
+    Normal = General
+    Regular = General
 End Enum
 End Namespace

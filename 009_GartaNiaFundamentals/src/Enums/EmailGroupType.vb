@@ -11,7 +11,7 @@ Public Enum EmailGroupType
     SentDateConversations = 4
     ' Further members that callers use, numbered after the last value in order of first use.
     NotJounalizedDailyMail = 5
-    EmailConversation = 6
-    None = 7
+    EmailConversation = SentDateConversations
+    None = Undefined
 End Enum
 End Namespace

@@ -16,11 +16,11 @@ Public Enum FavouritesListFilter As Integer
     [Private] = 10
     GetAllItemExceptDeleted = 11
     ' Further members that callers use, numbered after the last value in order of first use.
-    AllFavourites = 12
-    BusinessUnits = 13
-    ArchiveCabinets = 14
-    Cases = 15
-    Folders = 16
-    Documents = 17
+    AllFavourites = All
+    BusinessUnits = ByBusinessUnits
+    ArchiveCabinets = ByArchiveCabinets
+    Cases = ByCases
+    Folders = ByFolders
+    Documents = ByDocuments
 End Enum
 End Namespace

@@ -588,14 +588,6 @@ Namespace Enums
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
         ContextMenuEditorAccess = 78329
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
-        ExplorerView = 78330
-        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
-        FileViewProperty = 78331
-        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
-        DocumentViewProperty = 78332
-        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
-        FileFolderViewProperty = 78333
-        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
         ReadOU = 78334
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
         ArchiveCabinetViewProperty = 78335
@@ -623,10 +615,6 @@ Namespace Enums
         ContactTypeView = 78347
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
         ContactView = 78348
-        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
-        CreateDocument = 78349
-        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
-        ViewTemplate = 78350
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
         FileAccess = 78351
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
@@ -657,8 +645,6 @@ Namespace Enums
         CREATE_AGENDAITEM = 78364
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
         CREATE_MEETING = 78365
-        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
-        DELETE_DOCUMENT = 78366
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
         DELETE_MY_DOCUMENT = 78367
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
@@ -696,8 +682,6 @@ Namespace Enums
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
         EDIT_OWNS = 78384
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
-        DocumentDocumentCheckOut = 78385
-        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
         DocumentVersions = 78386
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
         DocumentDocumentSigningRequest = 78387
@@ -732,8 +716,6 @@ Namespace Enums
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
         DeleteFileFolder = 78402
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
-        DeleteEmptyFormFolder = 78403
-        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
         DeletePublicFolder = 78404
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
         DeleteFree = 78405
@@ -753,8 +735,6 @@ Namespace Enums
         RecycleBinRestorePermanently = 78412
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
         RecycleBinManageOwn = 78413
-        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
-        RecycleBinDeletePermanently = 78414
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
         RecycleBinManageDeletePermanentlyOwn = 78415
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
@@ -800,19 +780,11 @@ Namespace Enums
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
         DocumentEditAnyVersion = 78436
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
-        JournalCreateItem = 78437
-        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
-        JournalDeleteItem = 78438
-        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
-        JournalEditItem = 78439
-        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
         AddSectionAtAnyLevel = 78441
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
         EMPTY_RECYCLE_BIN_ADMINISTRATION_AND_USER_ONLY = 78442
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
         EMPTY_RECYCLE_BIN_ADMINISTRATION = 78443
-        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
-        ShortcutManage = 78444
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
         PublishDocument = 78445
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
@@ -827,10 +799,6 @@ Namespace Enums
         FileSystemEditOuFolderProperties = 78450
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
         FileSystemEditDocumentProperties = 78451
-        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
-        FileSystemEditFileProperties = 78452
-        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
-        FileSystemEditFileFolderProperties = 78453
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
         FileSystemEditFormFolderProperties = 78454
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
@@ -851,10 +819,6 @@ Namespace Enums
         OU_File_Document_Create = 78462
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
         OU_AddressBook_ManageResponsible = 78463
-        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
-        OU_OU_Create = 78464
-        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
-        OU_File_File_Create = 78466
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
         OU_Allow_Formfolder_Sign = 78467
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
@@ -883,8 +847,6 @@ Namespace Enums
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
         MailList = 78479
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
-        ViewFile = 78480
-        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
         JournalFunction_IsJournalUsed = 78481
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
         AddressBookFunction_IsAddressBookUsed = 78482
@@ -903,8 +865,6 @@ Namespace Enums
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
         ABManageAllContacts = 78489
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
-        ABDeleteContact = 78490
-        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
         ABMergeContact = 78491
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
         NewLetterMailingList = 78492
@@ -918,10 +878,6 @@ Namespace Enums
         SeePermissions = 78496
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
         AB_EditPermission = 78497
-        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
-        AB_DisableContact = 78498
-        <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
-        AB_EnableContact = 78499
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>
         AB_RemoveContact = 78500
         <Label("Without label"), DescriptionItem("Without Description"), FunctionGroup("Without group")>

@@ -50,12 +50,12 @@ Public Enum MostRecentlyUsedId
     Search = 200000006
     WebApplicationParameter = 200000007
     ' Further members that callers use, numbered after the last value in order of first use.
-    SearchPhraseTitle = 200000008
-    SearchPhrase = 200000009
+    SearchPhraseTitle = SearchTitle
+    SearchPhrase = SearchFreeText
     UserMenu = 200000010
     DocumentTracking = 200000011
-    Undefined = 200000012
-    SearchOptionsTitle = 200000013
-    SearchFreeTextInTextFields = 200000014
+    Undefined = None
+    SearchOptionsTitle = SearchTitle
+    SearchFreeTextInTextFields = SearchFreeText
 End Enum
 End Namespace

@@ -22,14 +22,14 @@ Public Enum SearchCriteriaType
     JournalFilterCriteria = 13
     RequestFilterCriteria = 14
     DocumentType = 15
-    Document = 16
-    File = 17
-    All = 18
-    Files = 19
-    Documents = 20
-    FileFolders = 21
-    OrganisationUnitFolders = 22
-    FileSearch = 23
-    DocumentSearch = 24
+    Document = DocumentSearchTemplate
+    File = FileSearchTemplate
+    All = CommonSearchTemplate
+    Files = FileSearchTemplate
+    Documents = DocumentSearchTemplate
+    FileFolders = FolderSearchTemplate
+    OrganisationUnitFolders = OUFolderSearchTemplate
+    FileSearch = FileSearchTemplate
+    DocumentSearch = DocumentSearchTemplate
 End Enum
 End Namespace

@@ -8,7 +8,5 @@ Public Enum SearchItemsPerPage
 	TwentyItems = 20
 	FiftyItems = 50
 	HundredItems = 100
-    ' Further members that callers use, numbered after the last value in order of first use.
-    Twenty = 101
 End Enum
 End Namespace

@@ -9,11 +9,11 @@ Public Enum SearchResultNumber
 	TwoThousand=10248
 	ThreeThousand=10249
     ' Further members that callers use, numbered after the last value in order of first use.
-    ReturnedResults200 = 10250
-    ReturnedResults500 = 10251
-    ReturnedResults1000 = 10252
-    ReturnedResults2000 = 10253
-    ReturnedResults3000 = 10254
+    ReturnedResults200 = TwoHundred
+    ReturnedResults500 = FiveHundred
+    ReturnedResults1000 = Thousand
+    ReturnedResults2000 = TwoThousand
+    ReturnedResults3000 = ThreeThousand
     All = 10255
     Fifty = 10256
 End Enum

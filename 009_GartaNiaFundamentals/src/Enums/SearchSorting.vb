@@ -16,22 +16,22 @@ Public Enum SearchSorting
     ' Further members that callers use, numbered after the last value in order of first use.
     CreatedAscending = 10
     CreatedDescending = 11
-    ModifiedAscending = 12
-    ModifiedDescending = 13
-    TitleAscending = 14
-    TitleDescending = 15
+    ModifiedAscending = LastEdited_Asc
+    ModifiedDescending = LastEdited_Desc
+    TitleAscending = Title_Asc
+    TitleDescending = Title_Desc
     NumberAscending = 16
     NumberDescending = 17
     Score = 18
     None = 19
-    Text_Ascending = 20
-    Relevance_Descending = 21
+    Text_Ascending = Title_Asc
+    Relevance_Descending = Relevance
     CreationDate_Ascending = 22
     CreationDate_Descending = 23
     DocumentDate_Descending = 24
-    ModificationDate_Ascending = 25
-    ModificationDate_Descending = 26
-    Text_Descending = 27
+    ModificationDate_Ascending = LastEdited_Asc
+    ModificationDate_Descending = LastEdited_Desc
+    Text_Descending = Title_Desc
     Relevance_Ascending = 28
     SearchSortingList = 29
 End Enum

@@ -8,8 +8,8 @@ Public Enum SelectedContactsType
 	OnlyEnabled
 	Mixed
     ' Further members that callers use, numbered after the last value in order of first use.
-    OnlyContactsDisabled = 3
-    OnlyContactsEnabled = 4
+    OnlyContactsDisabled = OnlyDisabled
+    OnlyContactsEnabled = OnlyEnabled
     OnlyUsers = 5
 End Enum
 End Namespace

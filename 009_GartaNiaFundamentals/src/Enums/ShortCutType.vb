@@ -6,6 +6,6 @@ Public Enum ShortCutType
 	Unknown
 	DocumentLetterMergeSource
     ' Further members that callers use, numbered after the last value in order of first use.
-    LetterMergeSource = 2
+    LetterMergeSource = DocumentLetterMergeSource
 End Enum
 End Namespace

@@ -9,6 +9,6 @@ Public Enum SortMode
 	Asc
 	Desc
     ' Further members that callers use, numbered after the last value in order of first use.
-    Ascending = 3
+    Ascending = Asc
 End Enum
 End Namespace

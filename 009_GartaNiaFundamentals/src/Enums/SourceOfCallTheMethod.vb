@@ -11,9 +11,9 @@ Public Enum SourceOfCallTheMethod
 	OUTree_GotFocus = 5
     ' Further members that callers use, numbered after the last value in order of first use.
     GartaNiaExplorerForm_GridVersions_SelectionChanged = 6
-    RibbonTabChanged = 7
+    RibbonTabChanged = Tab_CheckedChanged
     Ribbon = 8
-    OrganizationButtonClick = 9
-    TreeNodeSelect = 10
+    OrganizationButtonClick = OrganizationButtonItem_Click
+    TreeNodeSelect = OUTree_AfterNodeSelect
 End Enum
 End Namespace

@@ -34,10 +34,10 @@ Public Enum UserSaveSourceCaller
 	DNWE_ActivateUserAccount = 28
 	EntraIdService = 29
     ' Further members that callers use, numbered after the last value in order of first use.
-    GuiSource = 30
-    AdjustingNode = 31
-    CallFromCheckLanguage_AskUser = 32
+    GuiSource = HDEditForm
+    AdjustingNode = HDManagerForm
+    CallFromCheckLanguage_AskUser = CheckLanguage_AskUser
     CallFromCheckLanguage_AskUserRevert = 33
-    CallFromCheckLanguage_UpdateUserLanguage = 34
+    CallFromCheckLanguage_UpdateUserLanguage = CheckLanguage_UpdateUserLanguage
 End Enum
 End Namespace

@@ -112,7 +112,7 @@ Namespace Model
             Get
                 If (_PackageSize = -1) Then
                     _PackageSize = 5000000
-                    Dim val = Settings.AllSettings(Setting.SettingEnum.DocumentPackageSizeInBytes).Value
+                    Dim val = Settings.AllSettings(Setting.SettingEnum.Document_ContentPackageSize).Value
                     If (Not val Is Nothing AndAlso TypeOf (val) Is IntegerValue) Then
                         _PackageSize = CType(val, IntegerValue).Value(TypeSetting.AdminSetting)
                     End If

@@ -1378,7 +1378,7 @@ Namespace Model
 			OpenXML
 			BasicEditableTypes
 		    ' Further members that callers use, numbered after the last value in order of first use.
-		    OfficeOpenXml = 24
+		    OfficeOpenXml = OpenXML
 		    Excel2007 = 25
 		    Powerpoint2007 = 26
 		End Enum

@@ -92,7 +92,7 @@ Namespace Model
                 If Settings.SharedProvider Is Nothing Then Return -1
                 ' DirectCast needs the stored user setting to be a boxed Integer. Any other type
                 ' throws InvalidCastException.
-                Return CInt(Settings.AllSettings(Setting.SettingEnum.DefaultDocumentTypeForNewDailyMailDocument).Value(Setting.TypeSetting.UserSetting))
+                Return CInt(Settings.AllSettings(Setting.SettingEnum.DefaultDocumentTypeForDailyMail).Value(Setting.TypeSetting.UserSetting))
             End Get
 
         End Property

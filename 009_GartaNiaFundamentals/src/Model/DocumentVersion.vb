@@ -1381,10 +1381,10 @@ Public Class DocumentVersion
        ' Further members that callers use, numbered after the last value in order of first use.
        NotForShortcutOnly = 3
        AllByPermission = 4
-       Major = 5
-       Minor = 6
-       Published = 7
-       Draft = 8
+       Major = ShowLastPublish
+       Minor = ShowLastDraft
+       Published = ShowLastPublish
+       Draft = ShowLastDraft
    End Enum
 
    ''' <summary>

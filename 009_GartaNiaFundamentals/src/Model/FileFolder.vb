@@ -34,23 +34,23 @@ Namespace Model
             ' A folder of a case file; the move dialogs do not offer it as a target.
             File = 8
             ' Further members that callers use, numbered after the last value in order of first use.
-            MediaFolder = 9
+            MediaFolder = Media
             SearchRootFolder = 10
             DraftFolder = 11
             SearchFolder = 12
-            EmailFolder = 13
+            EmailFolder = Email
             TrashBasket = 14
             None = 15
-            Folder = 16
-            Agenda = 17
-            Mail = 18
+            Folder = Regular
+            Agenda = AgendaItem
+            Mail = Email
             ' Further members that callers use, numbered after the last value in order of first use.
             SharedSaveBox = 19
             ProjectBasket = 20
             EmailGroup = 21
-            MediaItem = 22
+            MediaItem = Media
             RecycleBin = 23
-            Normal = 24
+            Normal = Regular
             MailArchive = 25
         End Enum
 

@@ -492,11 +492,11 @@ Namespace Model
             Dim sectionSearchFuzziness As New Section(Provider, SectionEnum.GeneralFolder_FuzzinessSearch, "@Settings_SettingsForSearch")
             Dim groupF As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@Settings_SettingsForSearch")
             AddSettingToGroup(groupF, SettingEnum.OUSearchFuzziness)
-            AddSettingToGroup(groupF, SettingEnum.SearchFuzzinessFileFolder)
-            AddSettingToGroup(groupF, SettingEnum.SearchFuzzinessDocument)
-            AddSettingToGroup(groupF, SettingEnum.SearchFuzzinessFile)
-            AddSettingToGroup(groupF, SettingEnum.SearchFuzzinessUser)
-            AddSettingToGroup(groupF, SettingEnum.SearchFuzzinessContact)
+            AddSettingToGroup(groupF, SettingEnum.FuzzinessFileFolderSearch)
+            AddSettingToGroup(groupF, SettingEnum.FuzzinessDocumentSearch)
+            AddSettingToGroup(groupF, SettingEnum.FuzzinessFileSearch)
+            AddSettingToGroup(groupF, SettingEnum.FuzzinessUserSearch)
+            AddSettingToGroup(groupF, SettingEnum.FuzzinessContactSearch)
             AddSettingToGroup(groupF, SettingEnum.SearchService_Indexing_FilesWithMaxSizeInMB)
             AddSettingToGroup(groupF, SettingEnum.IndexComponent_UseSmartUserSearch)
             AddSettingToGroup(groupF, SettingEnum.SearchResult_CountDocumentsWhichWillBeVisiblePerPage_General)
@@ -526,7 +526,7 @@ Namespace Model
             Dim sectionSecurity As New Section(Provider, SectionEnum.Security_General, "@Settings_Security")
 
             Dim groupPasswordComplexity As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@Settings_PasswordComplexity")
-            AddSettingToGroup(groupPasswordComplexity, SettingEnum.PasswordComplexity_MinimumLength)
+            AddSettingToGroup(groupPasswordComplexity, SettingEnum.PasswordPolicyComplexity_MinLength)
             AddSettingToGroup(groupPasswordComplexity, SettingEnum.PasswordComplexity_MustContainDigits)
             AddSettingToGroup(groupPasswordComplexity, SettingEnum.PasswordComplexity_MustContainNonalphanumericCharacters)
             AddSettingToGroup(groupPasswordComplexity, SettingEnum.PasswordComplexity_MustContainBothLowerAndUpperCases)
@@ -761,7 +761,7 @@ Namespace Model
             Dim groupModernAuthentication As New GartaNia.Fundamentals.Model.Setting.Group(Provider, "@Setting_ModernAuthentication")
             AddSettingToGroup(groupModernAuthentication, SettingEnum.DNWEAuthenticationService_ApiKey)
             AddSettingToGroup(groupModernAuthentication, SettingEnum.DNWEAuthenticationService_ServerUrl)
-            AddSettingToGroup(groupModernAuthentication, SettingEnum.DNWEAuthenticationService_ClientId)
+            AddSettingToGroup(groupModernAuthentication, SettingEnum.DNWE_Authentication_ClientID)
             sectionSMTP.AddGroup(groupModernAuthentication)
             folder.AddSection(sectionSMTP)
 
@@ -1120,7 +1120,7 @@ Namespace Model
             AddSettingToGroup(invisibleGroup, SettingEnum.DigitalPost_DenmarkStartFromDateTime)
             AddSettingToGroup(invisibleGroup, SettingEnum.DigitalPost_DenmarkStartFromDateTimeOutlook)
             AddSettingToGroup(invisibleGroup, SettingEnum.SearchService_Indexing_LDAPUrl)
-            AddSettingToGroup(invisibleGroup, SettingEnum.SearchService_Indexing_DtSearchSpecialFields)
+            AddSettingToGroup(invisibleGroup, SettingEnum.dtSearchIndexing_SpecialField)
             AddSettingToGroup(invisibleGroup, SettingEnum.ExecutionInNextJobIsStarted)
             AddSettingToGroup(invisibleGroup, SettingEnum.DeviationCaseCPR)
             AddSettingToGroup(invisibleGroup, SettingEnum.CurrentVersionNumber)
@@ -1635,7 +1635,7 @@ Namespace Model
         End Property
         Public ReadOnly Property dtSearchIndexing_SpecialField() As String
             Get
-                Return Settings.AllSettings(SettingEnum.SearchService_Indexing_DtSearchSpecialFields).Value(TypeSetting.AdminSetting, False)
+                Return Settings.AllSettings(SettingEnum.dtSearchIndexing_SpecialField).Value(TypeSetting.AdminSetting, False)
             End Get
         End Property
         Public ReadOnly Property GetCPRValidationException() As String
@@ -1647,7 +1647,7 @@ Namespace Model
             Get
                 ' The stored text is converted to Integer implicitly. Text that isn't a number,
                 ' including empty text, throws.
-                Return Settings.AllSettings(SettingEnum.SearchFuzzinessUser).Value(TypeSetting.AdminSetting, False)
+                Return Settings.AllSettings(SettingEnum.FuzzinessUserSearch).Value(TypeSetting.AdminSetting, False)
             End Get
         End Property
         Public ReadOnly Property GetUserGroupSearchFuzziness() As Integer
@@ -1658,19 +1658,19 @@ Namespace Model
         End Property
         Public ReadOnly Property GetDocumentSearchFuzziness() As Integer
             Get
-                Return Settings.AllSettings(SettingEnum.SearchFuzzinessDocument).Value(TypeSetting.AdminSetting, False)
+                Return Settings.AllSettings(SettingEnum.FuzzinessDocumentSearch).Value(TypeSetting.AdminSetting, False)
             End Get
         End Property
 
         Public ReadOnly Property GetFileSearchFuzziness() As Integer
             Get
-                Return Settings.AllSettings(SettingEnum.SearchFuzzinessFile).Value(TypeSetting.AdminSetting, False)
+                Return Settings.AllSettings(SettingEnum.FuzzinessFileSearch).Value(TypeSetting.AdminSetting, False)
             End Get
         End Property
 
         Public ReadOnly Property GetFileFolderSearchFuzziness() As Integer
             Get
-                Return Settings.AllSettings(SettingEnum.SearchFuzzinessFileFolder).Value(TypeSetting.AdminSetting, False)
+                Return Settings.AllSettings(SettingEnum.FuzzinessFileFolderSearch).Value(TypeSetting.AdminSetting, False)
             End Get
         End Property
 
@@ -1682,7 +1682,7 @@ Namespace Model
 
         Public ReadOnly Property GetContactSearchFuzziness() As Integer
             Get
-                Return Settings.AllSettings(SettingEnum.SearchFuzzinessContact).Value(TypeSetting.AdminSetting, False)
+                Return Settings.AllSettings(SettingEnum.FuzzinessContactSearch).Value(TypeSetting.AdminSetting, False)
             End Get
         End Property
 
@@ -1951,7 +1951,7 @@ Namespace Model
                     _DebugListNotNecessaryItems = New List(Of SettingEnum)
                     _DebugListNotNecessaryItems.Add(SettingEnum.LastDateTimeUpdatePackagesFromSoftwareUpdate)
                     _DebugListNotNecessaryItems.Add(SettingEnum.ADO_PathToLogFile)
-                    _DebugListNotNecessaryItems.Add(SettingEnum.SMTPServer_InNotification)
+                    _DebugListNotNecessaryItems.Add(SettingEnum.Notification_Smtp_Server)
                     _DebugListNotNecessaryItems.Add(SettingEnum.LicenseService_ConnectionString)
                     _DebugListNotNecessaryItems.Add(SettingEnum.LicenseService_HardwareId)
                     _DebugListNotNecessaryItems.Add(SettingEnum.NumberHtmlObjectID)

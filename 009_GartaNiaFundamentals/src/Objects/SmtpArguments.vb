@@ -115,7 +115,7 @@ Namespace Objects
 
       arguments.SMTPServer = CType(Value.GetValueNew(provider, SettingEnum.Notification_Smtp_Server),
                                                          UrlValue).Value(TypeSetting.AdminSetting)
-      arguments.SMTPMailFrom = CType(Value.GetValueNew(provider, SettingEnum.Notification_Smtp_Frommail),
+      arguments.SMTPMailFrom = CType(Value.GetValueNew(provider, SettingEnum.Notification_Smtp_MailFrom),
                                          EmailValue).Value(TypeSetting.AdminSetting)
       arguments.SMTPNameFrom = CType(Value.GetValueNew(provider, SettingEnum.Notification_Smtp_NameFrom),
                                          StringValue).Value(TypeSetting.AdminSetting)
@@ -129,14 +129,14 @@ Namespace Objects
         arguments.SMTPPassword = Functions.Password.DecryptData(encryptedPassword)
       End If
 
-      arguments.OAuth2_ClientId = CType(Value.GetValueNew(provider, SettingEnum.Notification_SMTP_OAuth_ClientId),
+      arguments.OAuth2_ClientId = CType(Value.GetValueNew(provider, SettingEnum.Notification_OAuth2_ClientId),
                                                          StringValue).Value(TypeSetting.AdminSetting)
-      arguments.OAuth2_TenantId = CType(Value.GetValueNew(provider, SettingEnum.Notification_SMTP_OAuth_TenantId),
+      arguments.OAuth2_TenantId = CType(Value.GetValueNew(provider, SettingEnum.Notification_OAuth2_TenantId),
                                          StringValue).Value(TypeSetting.AdminSetting)
-      arguments.OAuth2_SecretId = CType(Value.GetValueNew(provider, SettingEnum.Notification_SMTP_OAuth_SecretId),
+      arguments.OAuth2_SecretId = CType(Value.GetValueNew(provider, SettingEnum.Notification_OAuth2_SecretId),
                                          StringValue).Value(TypeSetting.AdminSetting)
       ' Any other drop-down value leaves the default of AzurePublic.
-      Select Case CType(Value.GetValueNew(provider, SettingEnum.Notification_SMTP_OAuth2_AzureCloudInstance),
+      Select Case CType(Value.GetValueNew(provider, SettingEnum.Notification_OAuth2_AzureCloudInstance),
                         DropDownValueNew).Value(TypeSetting.AdminSetting)
         Case SettingDropDownItemNew.OAuth2_AzureChina
           arguments.OAuth2_AzureCloudInstance = AzureCloudInstance.AzureChina

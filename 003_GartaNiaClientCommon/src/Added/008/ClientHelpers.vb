@@ -31,7 +31,7 @@ Namespace Global.GartaNia.Client
         ''' <summary>Whether the user may manage the shortcuts of the item (a tree or grid item).</summary>
         Public Shared Function CheckShortCutManagePermissions(item As Object) As Boolean
             Dim permission As ClientObjects.Permission = ItemPermission(item)
-            Return permission IsNot Nothing AndAlso permission.HasPermission(Global.GartaNia.Fundamentals.Enums.Function.ShortcutManage)
+            Return permission IsNot Nothing AndAlso permission.HasPermission(Global.GartaNia.Fundamentals.Enums.Function.Manage_Shortcuts)
         End Function
 
         ''' <summary>Whether the user may manage the shortcuts of the object of the tree node.</summary>
@@ -39,7 +39,7 @@ Namespace Global.GartaNia.Client
             Dim model As Global.GartaNia.Fundamentals.Model.Nodes.NodeBase = TryCast(node?.Tag, Global.GartaNia.Fundamentals.Model.Nodes.NodeBase)
             If model Is Nothing Then Return False
             Dim permission As ClientObjects.Permission = PermissionOf(Global.GartaNia.Fundamentals.Enums.Convert.NodeTypeToTableId(model.NodeType, True), model.Id)
-            Return permission IsNot Nothing AndAlso permission.HasPermission(Global.GartaNia.Fundamentals.Enums.Function.ShortcutManage)
+            Return permission IsNot Nothing AndAlso permission.HasPermission(Global.GartaNia.Fundamentals.Enums.Function.Manage_Shortcuts)
         End Function
 
         ''' <summary>Whether the user may write to the assignee of a task: only to another user.</summary>

@@ -7,8 +7,8 @@ Namespace Fundamentals.Enums
         Persons
         ' Further members that callers use, numbered after the last value in order of first use.
         BothCompaniesAndPersons = 2
-        onlyAU_c_persons = 3
+        onlyAU_c_persons = Persons
         NotSet = 4
-        Company_OnlyShowCompanies = 5
+        Company_OnlyShowCompanies = Companies
     End Enum
 End Namespace

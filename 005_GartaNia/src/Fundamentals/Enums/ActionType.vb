@@ -26,14 +26,14 @@ Namespace Fundamentals.Enums
         ' Further members that callers use, numbered after the last value in order of first use.
         Publish = 17
         Edit = 18
-        NewVersion = 19
+        NewVersion = NewMinorVersion
         CheckInMajorVersion = 20
         NewMajorVersionOrNewVersion = 21
-        Custom = 22
+        Custom = NewCustomVersion
         CreateNewDocumentVersion = 23
         CreateNewDocument = 24
-        CreateNewDocumentAsPDF = 25
-        CreateNewDocumentAsPDFA = 26
+        CreateNewDocumentAsPDF = PdfVersion
+        CreateNewDocumentAsPDFA = PdfAVersion
         rollbackVersion = 27
         Mail = 28
         InsertOnly = 29

@@ -8,10 +8,10 @@ Namespace Fundamentals.Enums
         Company = 2
         CompanyContact = 3
         ' Further members that callers use, numbered after the last value in order of first use.
-        None = 4
-        CompanyOnly = 5
-        CompanyWithContact = 6
-        ContactOnly = 7
-        Undefined = 8
+        None = Unknown
+        CompanyOnly = Company
+        CompanyWithContact = CompanyContact
+        ContactOnly = Contact
+        Undefined = Unknown
     End Enum
 End Namespace

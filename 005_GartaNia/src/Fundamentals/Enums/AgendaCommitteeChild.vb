@@ -22,11 +22,11 @@ Namespace Fundamentals.Enums
         MeetingMaterial = 14
         Corrections = 15
         Agenda = 16
-        MyCases = 17
-        AgendaAllItems = 18
-        AgendaFixedItems = 19
-        Draft = 20
-        QueueFolder = 21
+        MyCases = CaseManagement
+        AgendaAllItems = Inbox
+        AgendaFixedItems = FixedItems
+        Draft = CaseManagement
+        QueueFolder = Inbox
         SignedFolder = 22
     End Enum
 End Namespace

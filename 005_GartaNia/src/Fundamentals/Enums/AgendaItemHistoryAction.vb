@@ -26,18 +26,18 @@ Namespace Fundamentals.Enums
         DecisionJournalised = 18 'Вписано решение към папка Визуализация
         CopiedAndEdited = 19
         ' Further members that callers use, numbered after the last value in order of first use.
-        None = 20
-        TransferredFromCase = 21
-        ReturnedToCase = 22
-        MovedToCommitteeDraft = 23
-        MovedToCommittee = 24
-        CopiedToCommitteeQueue = 25
-        MeetingStatusChanged = 26
-        DeleteDecision = 27
-        JournalizeDocument = 28
-        ItemCopiedAndEdited = 29
+        None = NotDefined
+        TransferredFromCase = TransferredFromFile
+        ReturnedToCase = ReturnedToFile
+        MovedToCommitteeDraft = MovedToAnotherCommiteeDraft
+        MovedToCommittee = MovedToAnotherCommiteeQueue
+        CopiedToCommitteeQueue = CopiedToAnotherCommiteeQueue
+        MeetingStatusChanged = MeetingStatusIsChanged
+        DeleteDecision = DecisionDeleted
+        JournalizeDocument = DecisionJournalised
+        ItemCopiedAndEdited = CopiedAndEdited
         AddAgendaItem = 30
-        MoveToMeeting = 31
+        MoveToMeeting = MovedToMeeting
         Copy = 32
         PageBreakChanged = 33
     End Enum

@@ -13,20 +13,20 @@ Namespace Fundamentals.Enums
         MobileAppendix = 6
         MobileAdHoc = 7
         ' Further members that callers use, numbered after the last value in order of first use.
-        Undefined = 8
-        Content = 9
-        AllItems = 10
+        Undefined = Unknown
+        Content = MainAgenda
+        AllItems = All
         Point = 11
         Decision = 12
         OtherSubject = 13
-        Agenda = 14
+        Agenda = MainAgenda
         Minutes = 15
         MinutesDecisions = 16
         Complete = 17
         Invitation = 18
         InvitationSupplement = 19
         InvitationMergeDocument = 20
-        AgendaAppendix = 21
+        AgendaAppendix = Appendix
         Journal = 22
         Normal = 23
         Final = 24

@@ -8,9 +8,9 @@ Namespace Fundamentals.Enums
         DoubleClosed = 2
         ExternalOpen = 3
         ' Further members that callers use, numbered after the last value in order of first use.
-        IsOpen = 4
-        NotLocked = 5
-        External = 6
+        IsOpen = Open
+        NotLocked = Open
+        External = ExternalOpen
         Canceled = 7
     End Enum
 End Namespace

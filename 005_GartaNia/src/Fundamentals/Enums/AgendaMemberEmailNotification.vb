@@ -7,8 +7,8 @@ Namespace Fundamentals.Enums
         Agenda = 1
         Agenda_Minutes = 2
         ' Further members that callers use, numbered after the last value in order of first use.
-        AgendaItem = 3
-        AgendaItemAndMinutes = 4
+        AgendaItem = Agenda
+        AgendaItemAndMinutes = Agenda_Minutes
         All = 5
         AllAgendas_NoAppendix_NoMinutes = 6
     End Enum

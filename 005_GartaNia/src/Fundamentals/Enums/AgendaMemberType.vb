@@ -8,9 +8,9 @@ Namespace Fundamentals.Enums
         Stakeholder_group = 2
         ' Further members that callers use, numbered after the last value in order of first use.
         Active = 3
-        User = 4
+        User = Memeber
         User_Proxy = 5
-        Stakeholder = 6
-        StakeholderGroup = 7
+        Stakeholder = Stakeholder_user
+        StakeholderGroup = Stakeholder_group
     End Enum
 End Namespace

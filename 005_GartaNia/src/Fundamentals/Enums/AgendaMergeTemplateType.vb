@@ -10,11 +10,11 @@ Namespace Fundamentals.Enums
         Agenda_Item_Outbox
         Agenda_External
         ' Further members that callers use, numbered after the last value in order of first use.
-        Agenda = 6
+        Agenda = Agenda_Total
         None = 7
-        AgendaItems = 8
-        AgendaDecisionMakingTable = 9
-        AgendaDecisionMakingFollowUPCommitteeTable = 10
-        AgendaExternalMeeting = 11
+        AgendaItems = Agenda_Item
+        AgendaDecisionMakingTable = Agenda_Item_Decision
+        AgendaDecisionMakingFollowUPCommitteeTable = Agenda_Item_Outbox
+        AgendaExternalMeeting = Agenda_External
     End Enum
 End Namespace

@@ -20,11 +20,11 @@ Namespace Fundamentals.Enums
         HtmlString = 13
         AttendeeString = 14
         List = 15
-        None = 16
+        None = Unknown
         SingleValue = 17
         ItemList = 18
         Table = 19
-        Link = 20
-        PageBreak = 21
+        Link = Hyperlinks
+        PageBreak = Page_break
     End Enum
 End Namespace

@@ -11,9 +11,9 @@ Namespace Fundamentals.Enums
         AgendaMeetingWithItems = 4
         AgendaItem = 5
         ' Further members that callers use, numbered after the last value in order of first use.
-        Folder = 6
-        Committee = 7
-        Meeting = 8
+        Folder = AgendaFolder
+        Committee = AgendaCommittee
+        Meeting = AgendaMeeting
         AgendaItemFile = 9
         Classification = 10
         Location = 11

@@ -13,12 +13,12 @@ Namespace Fundamentals.Enums
         AlertNotification = 5
         UserExpirePassword = 6
         ' Further members that callers use, numbered after the last value in order of first use.
-        GartaniaDriveMissingFilesAlert = 7
-        WatchFolderNotEmpty = 8
-        Notification = 9
-        SigningAlert = 10
-        SystemAlert = 11
-        SigningNeed = 12
+        GartaniaDriveMissingFilesAlert = GartaniaDrive
+        WatchFolderNotEmpty = GartaniaDrive
+        Notification = AlertNotification
+        SigningAlert = Signing
+        SystemAlert = System
+        SigningNeed = Signing
         NewTask = 13
     End Enum
 End Namespace

@@ -12,7 +12,7 @@ Namespace Fundamentals.Enums
         LastMonth = 6
         Older = 7
         ' Further members that callers use, numbered after the last value in order of first use.
-        Earlier = 8
-        EarlierThisWeek = 9
+        Earlier = Older
+        EarlierThisWeek = ThisWeek
     End Enum
 End Namespace

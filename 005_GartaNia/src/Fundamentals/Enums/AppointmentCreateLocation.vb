@@ -6,7 +6,7 @@ Namespace Fundamentals.Enums
         ''' </summary>
         <Obsolete("This item is no longer used")> ExchangeServer
         ' Further members that callers use, numbered after the last value in order of first use.
-        LocalCalendar = 2
+        LocalCalendar = Local
         Unknown = -1
     End Enum
 

@@ -7,6 +7,6 @@ Namespace Fundamentals.Enums
         Archive = 1
         InheritedFromParent = 2
         ' Further members that callers use, numbered after the last value in order of first use.
-        InheritFromParent = 3
+        InheritFromParent = InheritedFromParent
     End Enum
 End Namespace

@@ -8,11 +8,11 @@ Namespace Fundamentals.Enums
         <Label("@General_URLToDocument")> DocumentUrl = 3
         DocumentAsPdf
         ' Further members that callers use, numbered after the last value in order of first use.
-        Link = 5
-        Url = 6
+        <Label("@General_DNOLink")> Link = DnoLink
+        <Label("@General_URLToDocument")> Url = DocumentUrl
         clip = 7
-        UrlToDocument = 8
+        <Label("@General_URLToDocument")> UrlToDocument = DocumentUrl
         ItemVersion = 9
-        Pdf = 10
+        Pdf = DocumentAsPdf
     End Enum
 End Namespace

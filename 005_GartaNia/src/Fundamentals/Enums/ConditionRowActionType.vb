@@ -8,10 +8,10 @@ Namespace Fundamentals.Enums
         SetMandatory
         AddFieldValue
         ' Further members that callers use, numbered after the last value in order of first use.
-        MoveFieldVisibility = 4
-        ChangeMandatory = 5
+        MoveFieldVisibility = SetVisibility
+        ChangeMandatory = SetMandatory
         GetFieldValue = 6
-        ChangeMandatoryProperty = 7
-        ChangeVisibleProperty = 8
+        ChangeMandatoryProperty = SetMandatory
+        ChangeVisibleProperty = SetVisibility
     End Enum
 End Namespace

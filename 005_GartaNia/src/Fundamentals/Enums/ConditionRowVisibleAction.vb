@@ -6,6 +6,6 @@ Namespace Fundamentals.Enums
         Visible = 1
         Hidden
         ' Further members that callers use, numbered after the last value in order of first use.
-        Invisible = 3
+        Invisible = Hidden
     End Enum
 End Namespace

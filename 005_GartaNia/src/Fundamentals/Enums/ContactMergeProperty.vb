@@ -47,13 +47,13 @@ Namespace Fundamentals.Enums
         CompanyEMail = 39
         CompanySpecificEmail = 40
         BeneficiaryAccount = 41
-        WebPage = 42
-        PhoneNumber = 43
-        OtherPhoneNumber = 44
-        PrimaryEmail = 45
-        Email = 46
-        Address = 47
-        OtherAddress = 48
+        WebPage = URL
+        PhoneNumber = Phone_Primary
+        OtherPhoneNumber = Phone_OtherType
+        PrimaryEmail = Email_Primary
+        Email = Email_OtherType
+        Address = Address_Primary
+        OtherAddress = Address_OtherType
         Entity = 49
         CompanyAddress = 50
     End Enum

@@ -7,6 +7,6 @@ Namespace Fundamentals.Enums
         Paper = 2
         NotRelevant = 3
         ' Further members that callers use, numbered after the last value in order of first use.
-        PartiallyDigital = 4
+        PartiallyDigital = PartlyDigital
     End Enum
 End Namespace

@@ -9,10 +9,10 @@ Namespace Fundamentals.Enums
         ' Further members that callers use, numbered after the last value in order of first use.
         Removed = 3
         UnderDefinition = 4
-        Available = 5
-        UserSelected = 6
-        ParentFolderSelected = 7
-        NotDiscarded = 8
+        Available = None
+        UserSelected = Discarded
+        ParentFolderSelected = DiscardedAsChild
+        NotDiscarded = None
         Final = 9
         Scheduled = 10
         Unknown = 11

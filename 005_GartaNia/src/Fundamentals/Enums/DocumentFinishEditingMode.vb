@@ -14,14 +14,14 @@ Namespace Fundamentals.Enums
         PublishAndSignBankID
         SaveAsDraftAndContinueEditing 'SaveAsDraft And ReOpenForEdit
         ' Further members that callers use, numbered after the last value in order of first use.
-        Publish = 9
-        SaveAndContinueEditing = 10
+        Publish = SaveAsPublished
+        SaveAndContinueEditing = SaveAsDraftAndContinueEditing
         Undefined = 11
         PublishAndContinueEditing = 12
-        Save = 13
-        PublishAndSignWithNemId = 14
-        PublishAndSignWithBankId = 15
-        UndoCheckOut = 16
-        ContinueCheckOut = 17
+        Save = SaveAsDraft
+        PublishAndSignWithNemId = PublishAndSignNemID
+        PublishAndSignWithBankId = PublishAndSignBankID
+        UndoCheckOut = UndoEdit
+        ContinueCheckOut = SaveAsDraftAndContinueEditing
     End Enum
 End Namespace

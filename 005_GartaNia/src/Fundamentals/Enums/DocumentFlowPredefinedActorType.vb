@@ -9,7 +9,7 @@ Namespace Fundamentals.Enums
         UserPicker = 2
         GroupPicker = 3
         ' Further members that callers use, numbered after the last value in order of first use.
-        Undefined = 4
+        Undefined = Unknown
         DocumentAuthor = 5
         MetaFormField = 6
     End Enum

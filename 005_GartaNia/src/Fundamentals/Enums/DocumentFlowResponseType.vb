@@ -10,10 +10,10 @@ Namespace Fundamentals.Enums
         Negative
         NegativeStopFlow
         ' Further members that callers use, numbered after the last value in order of first use.
-        Approved = 4
-        Rejected = 5
-        StopApproved = 6
-        StopRejected = 7
-        Undefined = 8
+        Approved = Positive
+        Rejected = Negative
+        StopApproved = PositiveStopFlow
+        StopRejected = NegativeStopFlow
+        Undefined = Unknown
     End Enum
 End Namespace

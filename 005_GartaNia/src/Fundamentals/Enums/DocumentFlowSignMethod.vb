@@ -7,6 +7,6 @@ Namespace Fundamentals.Enums
         ADPassword
 
         ' Further members that callers use, numbered after the last value in order of first use.
-        Password = 2
+        Password = ADPassword
     End Enum
 End Namespace

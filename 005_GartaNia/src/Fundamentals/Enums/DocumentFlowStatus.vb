@@ -7,6 +7,6 @@ Namespace Fundamentals.Enums
         Completed = 1
         Cancelled = 2
         ' Further members that callers use, numbered after the last value in order of first use.
-        InProgress = 3
+        InProgress = Active
     End Enum
 End Namespace

@@ -6,6 +6,6 @@ Namespace Fundamentals.Enums
         None = 0
         Journalized = 1
         ' Further members that callers use, numbered after the last value in order of first use.
-        Locked_Journalized = 2
+        Locked_Journalized = Journalized
     End Enum
 End Namespace

@@ -16,9 +16,9 @@ Namespace Fundamentals.Enums
         SetWhenSentToDocumentBox = 12
         ShowDocumentAsConfidential = 13
         ' Further members that callers use, numbered after the last value in order of first use.
-        StatusOnlyOnDraft = 14
-        StatusOnlyOnPublished = 15
-        DocumentReadonly = 16
+        StatusOnlyOnDraft = SetStatusOnlyOnDraft
+        StatusOnlyOnPublished = SetStatusOnlyOnPublished
+        DocumentReadonly = [ReadOnly]
         Default_FOR_DRAFT = SetWhenDraftCreated
         Default_FOR_PUBLISH = SetWhenPublishedCreated
     End Enum

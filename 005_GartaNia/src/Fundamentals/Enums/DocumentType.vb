@@ -28,21 +28,21 @@ Namespace Fundamentals.Enums
         Internal = 19
         General = 20
         Standard = 21
-        ReportToPrint = 22
-        OfficeTemplate = 23
+        ReportToPrint = Report
+        OfficeTemplate = Template
         GartaNiaDocument = 24
         Local = 25
         PublicEmbedded = 26
         ConversationEmbedded = 27
-        Agenda_DecisionDocument = 28
-        AnnotatedDocument = 29
+        Agenda_DecisionDocument = AgendaDecision
+        AnnotatedDocument = AgendaAnnotatedDocument
         Excelworksheet = 30
         Document = 31
         Attachment = 32
         Letter = 33
         LetterMergeSourceComplex = 34
         InternDocument = 35
-        TemplateDocument = 36
+        TemplateDocument = Template
         MergeSourceDocx = 37
         MergeSourceTemplate = 38
         LetterMergeTemplate = 39
@@ -72,7 +72,7 @@ Namespace Fundamentals.Enums
         TextMergeTemplate = 57
         Spreadsheet = 58
         OneNote = 59
-        AGENDA_DECISION = 60
+        AGENDA_DECISION = AgendaDecision
         ExternalDocumentMirroring = 61
     End Enum
 End Namespace

@@ -736,7 +736,7 @@ Namespace Fundamentals.Enums.Designer
     MaxValueAsNumberOfChars = 38
     CodeType = 39
     MaxValueAsDigits = 40
-    ComboBoxValueRelatedValueList = 41
+    ComboBoxValueRelatedValueList = RelatedComboBoxItemsList
   End Enum
 
   Namespace SuperGrid
@@ -794,10 +794,10 @@ Namespace Fundamentals.Enums.Designer
     AliasBeforeName = 1
     NoAliasInText = 2
     ' Further members that callers use, numbered after the last value in order of first use.
-    NoAlias_Only = 3
-    AliasTranslation = 4
-    TranslationAlias = 5
-    Translation = 6
+    NoAlias_Only = NoAliasInText
+    AliasTranslation = AliasBeforeName
+    TranslationAlias = NameBeforeAlias
+    Translation = NoAliasInText
   End Enum
 
   Public Enum FormUsage
@@ -829,15 +829,15 @@ Namespace Fundamentals.Enums.Designer
     ReportForm = 11
     WorkflowFormTrigger = 12
     StructureForm = 13
-    DataForm = 14
-    FileForm = 15
+    DataForm = FormData
+    FileForm = File
     ActionForm = 16
     ImportExportForm = 17
     NoteForm = 18
-    Task = 19
+    Task = Notification
     Contact = 20
     Form = 21
-    LetterMailing = 22
+    LetterMailing = LetterMailingList
     Subform = 23
     ID = 24
     Project = 25
@@ -867,16 +867,16 @@ Namespace Fundamentals.Enums.Designer
     MetaFormsMobileDesigner = 49
     MetaFormsTabletDesigner = 50
     MetaFormsDnweDesigner = 51
-    Letters = 52
-    Files = 53
-    Documents = 54
-    Tasks = 55
-    Organization = 56
-    Persons = 57
+    Letters = Template
+    Files = File
+    Documents = Document
+    Tasks = Notification
+    Organization = Company
+    Persons = Person
     WorkFlowForms = 58
-    Users = 59
-    MailingLists = 60
-    CheckInDoc = 61
+    Users = User
+    MailingLists = LetterMailingList
+    CheckInDoc = DocumentCheckIn
     GeneralNotification = 62
     Create = 63
     StartUpForm = 64
@@ -1746,9 +1746,9 @@ Namespace Fundamentals.Enums.Designer
     Standard = 11
     NoAction = 12
     Model = 13
-    MetaFormsMobileDesigner = 14
-    MetaFormsTabletDesigner = 15
-    MetaFormsDnweDesigner = 16
+    MetaFormsMobileDesigner = Mobile
+    MetaFormsTabletDesigner = Tablet
+    MetaFormsDnweDesigner = Dnwe
   End Enum
 
 
@@ -1796,51 +1796,51 @@ Namespace Fundamentals.Model.Configuration
     ngDPService = 31
     EntraIdSynchronizationService = 32
     ' Further members that callers use, numbered after the last value in order of first use.
-    Server = 33
-    ADSyncronizationService = 34
-    DtSearchIndexingService = 35
-    ImageTextExtractionService = 36
-    NotificationService = 37
-    TextExtractionService = 38
-    WorkflowEmailService = 39
-    WorkFlowEventManager = 40
-    ThumbnailPreviewCreationService = 41
-    DocumentImportService = 42
-    PermissionChangeTrackingService = 43
-    PropertyMonitorService = 44
-    AutomaticDiscardingService = 45
-    VideoConvertorService = 46
-    CVRImportingService = 47
+    Server = WebServer
+    ADSyncronizationService = AdSync
+    DtSearchIndexingService = dtSearch
+    ImageTextExtractionService = ImageTextExtraction
+    NotificationService = Notification
+    TextExtractionService = TextExtraction
+    WorkflowEmailService = WFEmailService
+    WorkFlowEventManager = WFEventManager
+    ThumbnailPreviewCreationService = ThumbnailPreview
+    DocumentImportService = DocumentImporter
+    PermissionChangeTrackingService = PermisisonChangeTracker
+    PropertyMonitorService = PropertyMonitor
+    AutomaticDiscardingService = AutomaticDiscarding
+    VideoConvertorService = VideoConvertor
+    CVRImportingService = CVRImporter
     RageServer = 48
-    DNWENotificationService = 49
-    GartaniaCVRService = 50
-    GartaNiaVacationService = 51
-    EntraIdSyncService = 52
-    CVRImport = 53
-    CVRServices = 54
-    PermissionChangeTracker = 55
-    CustomPropertyMonitor = 56
-    EmailDispatcher = 57
-    MailRoomImport = 58
-    MobileAlerts = 59
-    Signing = 60
-    WebHook = 61
-    EntraIdSync = 62
-    MobileService = 63
+    DNWENotificationService = DNWENotification
+    GartaniaCVRService = CVRService
+    GartaNiaVacationService = VacationService
+    EntraIdSyncService = EntraIdSynchronizationService
+    CVRImport = CVRImporter
+    CVRServices = CVRService
+    PermissionChangeTracker = PermisisonChangeTracker
+    CustomPropertyMonitor = PropertyMonitor
+    EmailDispatcher = EmailDispatcherService
+    MailRoomImport = MailRoomImportService
+    MobileAlerts = MobileAlertsService
+    Signing = SigningService
+    WebHook = WebHookService
+    EntraIdSync = EntraIdSynchronizationService
+    MobileService = Mobile
     [Property] = 64
-    ThumbnailPreviewCreation = 65
-    DocumentImport = 66
-    EntraIdSyncronization = 67
+    ThumbnailPreviewCreation = ThumbnailPreview
+    DocumentImport = DocumentImporter
+    EntraIdSyncronization = EntraIdSynchronizationService
     WFCollectEmailService = 68
     WebHookOptions = 69
-    dtSearchIndexing = 70
+    dtSearchIndexing = dtSearch
     IntegrationService = 71
     TIPC_SyncThread = 72
     TIPC_WorkstationNT = 73
     Unknown = 74
     NONE = 75
-    WebServerConfiguration = 76
-    ClientConfiguration = 77
+    WebServerConfiguration = WebServer
+    ClientConfiguration = Client
     Notused = 78
     Undefinited = NotDefined
     GartaNiaClient = Client
@@ -1854,8 +1854,8 @@ Namespace Fundamentals.Model.MicrosoftOfficeProperty
     BuiltIn = 0
     Custom = 1
     ' Further members that callers use, numbered after the last value in order of first use.
-    GartaNiaBuiltInField = 2
-    CustomField = 3
+    GartaNiaBuiltInField = BuiltIn
+    CustomField = Custom
     Field = 4
   End Enum
 End Namespace
@@ -1897,7 +1897,7 @@ Namespace Fundamentals.Enums.Workflow
 
     ' Further members that callers use, numbered after the last value in order of first use.
     Terminating = 100
-    Executing = 101
+    Executing = Running
     Suspended = 102
     Aborted = 103
     Initial = 104
@@ -1939,10 +1939,10 @@ Namespace Fundamentals.Enums.Workflow
     [PlusTen] = -10
     [PlusThirty] = -30
     ' Further members that callers use, numbered after the last value in order of first use.
-    NextWeek = 0
-    NextWorkdayBlock = 1
-    NextMonth = 2
-    NextWorkday = 3
+    NextWeek = [PlusSeven]
+    NextWorkdayBlock = [PlusTen]
+    NextMonth = [PlusThirty]
+    NextWorkday = [PlusOne]
   End Enum
 
   ''' <summary>
@@ -1955,10 +1955,10 @@ Namespace Fundamentals.Enums.Workflow
     [XDaysAfterDateMetaField] = 4
     [XDaysBeforeDueDate] = 5
     ' Further members that callers use, numbered after the last value in order of first use.
-    RightAfterTaskCreated = 6
-    XdaysAfterDate = 7
-    XdaysBeforeDate = 8
-    XDaysAfterTask = 9
+    RightAfterTaskCreated = [WhenTaskCreated]
+    XdaysAfterDate = [XDaysAfterDateMetaField]
+    XdaysBeforeDate = [XDaysBeforeDateMetaField]
+    XDaysAfterTask = [XDaysAfterTaskCreated]
     DateActivated = 10
     AfterDatePickerMetaField = 11
     AfterDateActivatedWithoutDatePickerMetafield = 12
@@ -2049,7 +2049,7 @@ Namespace Fundamentals.Enums.Workflow
     ''' </summary>
     BothShortcuts = 5
     ' Further members that callers use, numbered after the last value in order of first use.
-    PdfDocument = 6
+    PdfDocument = DocumentConvertedToPdf
     SourcePdf = 7
     LetterPdf = 8
   End Enum

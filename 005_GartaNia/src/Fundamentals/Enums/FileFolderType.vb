@@ -11,10 +11,10 @@ Namespace Fundamentals.Enums
         UploadedMedia = 6
         ' Further members that callers use, numbered after the last value in order of first use.
         Trash = 7
-        UploadedDocumentsFolder = 8
-        UploadedImagesFolder = 9
-        UploadedVideosFolder = 10
-        UploadedMediaFolder = 11
+        UploadedDocumentsFolder = UploadedDocuments
+        UploadedImagesFolder = UploadedImages
+        UploadedVideosFolder = UploadedVideos
+        UploadedMediaFolder = UploadedMedia
         Folder = 12
         [Default] = 13
         DrawingFolder = 14

@@ -7,7 +7,7 @@ Namespace Fundamentals.Enums
         InternalOnly = 1
         ExternalOnly = 2
         ' Further members that callers use, numbered after the last value in order of first use.
-        Internal = 3
-        External = 4
+        Internal = InternalOnly
+        External = ExternalOnly
     End Enum
 End Namespace

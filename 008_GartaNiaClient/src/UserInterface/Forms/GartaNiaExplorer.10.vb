@@ -330,15 +330,15 @@ Partial Public Class GartaNiaExplorer
                             e.Handled = True
                         End If
                         Exit Sub
-                    Case HotKey.HotKeyAction.ExternalPublishDocument
+                    Case HotKey.HotKeyAction.ExternalPublishSitePublishDocument
                         ExternalPublishDocument(hk)
                         e.Handled = True
                         Exit Sub
-                    Case HotKey.HotKeyAction.ExternalRepublishDocument
+                    Case HotKey.HotKeyAction.ExternalPublishSiteRePublishDocument
                         ExternalRepublishDocument(hk)
                         e.Handled = True
                         Exit Sub
-                    Case HotKey.HotKeyAction.ExternalUnpublishDocument
+                    Case HotKey.HotKeyAction.ExternalPublishSiteUnPublishDocument
                         ExternalUnpublishDocument(hk)
                         e.Handled = True
                         Exit Sub

@@ -531,7 +531,7 @@ exitSub:
         End Function
 
         Public Function GetImplicitDocShortcutPermissionFromSettings() As SettingDropDownItemNew
-            Dim dropDownValue As DropDownValueNew = CType(GartaNia.Fundamentals.Model.Settings.AllSettings(SettingEnum.ImplicitDocumentShortcutPermission).Value, DropDownValueNew)
+            Dim dropDownValue As DropDownValueNew = CType(GartaNia.Fundamentals.Model.Settings.AllSettings(SettingEnum.Implicit_Document_Shortcut_Permissions).Value, DropDownValueNew)
             Return dropDownValue.Value(TypeSetting.DefaultValue)
         End Function
 

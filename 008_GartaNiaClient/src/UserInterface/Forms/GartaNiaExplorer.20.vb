@@ -286,10 +286,10 @@ Partial Public Class GartaNiaExplorer
                 Dim selectedFileFolder As GartaNia.Fundamentals.Model.Nodes.FileFolder = DirectCast(selectedNode, GartaNia.Fundamentals.Model.Nodes.FileFolder)
                 ' Creating a document needs three things: the node and its parent file must be
                 ' unlocked, publish-or-draft permission, and CreateDocument permission.
-                newDocumentPermission = (Not selectedNode.LockedOrParentFileLocked() AndAlso ActionModel.DocumentAction.HasNewDocumentPermissionForPublishOrDraft(Client.CommonFunctions.FileFolderPermission(selectedFileFolder.Id)) AndAlso Client.CommonFunctions.FileFolderPermission(selectedFileFolder.Id).HasPermission([Function].CreateDocument))
+                newDocumentPermission = (Not selectedNode.LockedOrParentFileLocked() AndAlso ActionModel.DocumentAction.HasNewDocumentPermissionForPublishOrDraft(Client.CommonFunctions.FileFolderPermission(selectedFileFolder.Id)) AndAlso Client.CommonFunctions.FileFolderPermission(selectedFileFolder.Id).HasPermission([Function].Document_Create))
             ElseIf TypeOf selectedNode Is Fundamentals.Model.Nodes.File Then
                 Dim selectedFile As Fundamentals.Model.Nodes.File = DirectCast(selectedNode, Fundamentals.Model.Nodes.File)
-                newDocumentPermission = (Not selectedNode.LockedOrParentFileLocked() AndAlso ActionModel.DocumentAction.HasNewDocumentPermissionForPublishOrDraft(Client.CommonFunctions.FilePermission(selectedFile.Id)) AndAlso Client.CommonFunctions.FilePermission(selectedFile.Id).HasPermission([Function].CreateDocument))
+                newDocumentPermission = (Not selectedNode.LockedOrParentFileLocked() AndAlso ActionModel.DocumentAction.HasNewDocumentPermissionForPublishOrDraft(Client.CommonFunctions.FilePermission(selectedFile.Id)) AndAlso Client.CommonFunctions.FilePermission(selectedFile.Id).HasPermission([Function].Document_Create))
             Else
                 Return True
             End If
@@ -332,7 +332,7 @@ Partial Public Class GartaNiaExplorer
     Public Sub LocateTemplate(ByVal document As GartaNia.Fundamentals.Model.Document, ByVal progress As GartaNia.Client.App.RunningProcess, ByVal showEmptyFolderIfNotPermissionsToViewTemplates As Boolean, ByVal parentForm As Form)
         ' Without the general ViewTemplate permission, access is always denied. The check on this
         ' single template is skipped when an empty folder may be shown instead.
-        If Not Client.CommonFunctions.GeneralPermission.HasPermission([Function].ViewTemplate) OrElse (Not showEmptyFolderIfNotPermissionsToViewTemplates AndAlso Not CanViewTemplate(document)) Then
+        If Not Client.CommonFunctions.GeneralPermission.HasPermission([Function].Template_View) OrElse (Not showEmptyFolderIfNotPermissionsToViewTemplates AndAlso Not CanViewTemplate(document)) Then
             Dim Msg As String
             If Not String.IsNullOrEmpty(document.Number) Then
                 Msg = Client.Label.GetLabel("@Template_NoPermissionToAccessTemplate", New String() {document.Number})

@@ -223,7 +223,7 @@ Partial Public Class GartaNiaExplorer
                 ' Permissions are read on the parent folder for the current user, not on the
                 ' template document.
                 Dim perm As Fundamentals.Model.Permission.PermissionHashTable = New GartaNia.Client.ClientObjects.Permission(GartaNia.Fundamentals.Enums.TableId.Document, document.ParentId, My.MyApplication.Provider.UserId, Nothing)
-                canView = perm.HasPermission(Fundamentals.Enums.Function.ViewTemplate)
+                canView = perm.HasPermission(Fundamentals.Enums.Function.Template_View)
 
             End If
         End If

@@ -305,7 +305,7 @@ Namespace UserInterface.Forms
         End Sub
 
         Public Sub RestoreQSearchShortcutToRibbon()
-            HotKeysManager.SetShortCut(Me.QuickSearchButtonItem, Fundamentals.Model.HotKeys.HotKey.HotKeyAction.FocusQuickSearch)
+            HotKeysManager.SetShortCut(Me.QuickSearchButtonItem, Fundamentals.Model.HotKeys.HotKey.HotKeyAction.QuickSearch)
         End Sub
 
 #End Region

@@ -457,7 +457,7 @@ Partial Public Class GartaNiaExplorer
 
         Dim firstTimeInternalPublishAllowed As Boolean = False
         If committee.EnableFirstAgendaPublishing AndAlso
-                MyApplication.License.HasModule(License.LicenseType.PublishAgendasFirst) Then
+                MyApplication.License.HasModule(License.LicenseType.AgendaPublishToFirstAgenda) Then
             firstTimeInternalPublishAllowed = True
         End If
 

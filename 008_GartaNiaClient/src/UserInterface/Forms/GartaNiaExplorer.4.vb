@@ -236,7 +236,7 @@ Partial Public Class GartaNiaExplorer
 
         ' If agenda item has file attached then check DELETE_MY_DOCUMENT and DELETE_DOCUMENT.
         If hasPermission AndAlso ouItem.FileId > 0 Then
-            Dim hasDeleteDocPermission As Boolean = CommonFunctions.DocumentPermission(ouItem.Id).HasPermission([Function].DELETE_DOCUMENT)
+            Dim hasDeleteDocPermission As Boolean = CommonFunctions.DocumentPermission(ouItem.Id).HasPermission([Function].Document_Delete)
             Dim hasDeleteOwnDocPermission As Boolean = CommonFunctions.DocumentPermission(ouItem.Id).HasPermission([Function].DELETE_MY_DOCUMENT)
             Dim isOwnDocument As Boolean = ouItem.CreatedById = MyApplication.Provider.UserId
 

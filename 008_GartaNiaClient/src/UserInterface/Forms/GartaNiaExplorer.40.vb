@@ -328,7 +328,7 @@ Partial Public Class GartaNiaExplorer
             Dim searchPref As SearchUserPreferences
             searchPref = SearchUserPreferences.Create(CType(My.MyApplication.Provider, Fundamentals.Model.Provider))
             searchPref.Sorting = SearchSorting.None
-            searchPref.ItemsPerPage = SearchItemsPerPage.Twenty
+            searchPref.ItemsPerPage = SearchItemsPerPage.TwentyItems
             LoadComboValues(searchPref)
         End If
     End Sub

@@ -451,7 +451,7 @@ Namespace UserInterface.Forms
                     If FoundFile IsNot Nothing Then
                         ' Permission is read before the discarded check, but a discarded file is
                         ' reported as deleted whether or not the user may view it.
-                        Dim HasPermission As Boolean = FilePermission(FoundFile.Id).HasPermission(Fundamentals.Enums.Function.ViewFile)
+                        Dim HasPermission As Boolean = FilePermission(FoundFile.Id).HasPermission(Fundamentals.Enums.Function.File_View)
                         If FoundFile.Discarded Then
                             BringToFrontRespectingState()
                             QuickSearchShowMsgFileDeleted(FoundFile, process)

@@ -171,7 +171,7 @@ Namespace UserInterface.Forms
 
                     Dim allowCheckinout As Boolean = True
                     '*************** CHECKOUT
-                    CheckOutButtonItem.Enabled = (Not Common.MyApplication.Provider.IsAdmin AndAlso Not ouItem.IsTemplateReference AndAlso allowCheckinout AndAlso (ouItem.IsNotJournalizedDailyMailDocument OrElse documentPermission.HasPermission([Function].DocumentDocumentCheckOut)) AndAlso
+                    CheckOutButtonItem.Enabled = (Not Common.MyApplication.Provider.IsAdmin AndAlso Not ouItem.IsTemplateReference AndAlso allowCheckinout AndAlso (ouItem.IsNotJournalizedDailyMailDocument OrElse documentPermission.HasPermission([Function].Document_CheckOut)) AndAlso
                                                Not ouItem.ReadOnlyExtension AndAlso
                                                Not Common.MyApplication.OpenedDocuments.ContainsKey(ouItem.Id) AndAlso
                                                Not ouItem.IsNativeDocument AndAlso
@@ -193,7 +193,7 @@ Namespace UserInterface.Forms
                         Not ouItem.IsNativeDocument Then
 
                         If ouItem.CheckedOutToUserId = currentUserId Then 'it's the same user
-                            CheckInButtonItem.Enabled = (ouItem.IsNotJournalizedDailyMailDocument OrElse documentPermission.HasPermission([Function].DocumentDocumentCheckOut)) AndAlso
+                            CheckInButtonItem.Enabled = (ouItem.IsNotJournalizedDailyMailDocument OrElse documentPermission.HasPermission([Function].Document_CheckOut)) AndAlso
                                                         Not Common.MyApplication.OpenedDocuments.ContainsKey(ouItem.Id) AndAlso
                                                         ouItem.PACReferenceId = 0 AndAlso
                                                         Not ouItem.LockedOrParentFileLocked
@@ -206,7 +206,7 @@ Namespace UserInterface.Forms
                             ' This recomputes Check Out for the user who holds the checkout. The
                             ' admin, template reference, native and registration conditions from
                             ' the first evaluation are not part of it.
-                            CheckOutButtonItem.Enabled = allowCheckinout AndAlso Not ouItem.ReadOnlyExtension AndAlso (ouItem.IsNotJournalizedDailyMailDocument OrElse documentPermission.HasPermission([Function].DocumentDocumentCheckOut)) AndAlso Not Common.MyApplication.OpenedDocuments.ContainsKey(ouItem.Id) AndAlso ouItem.PACReferenceId = 0 _
+                            CheckOutButtonItem.Enabled = allowCheckinout AndAlso Not ouItem.ReadOnlyExtension AndAlso (ouItem.IsNotJournalizedDailyMailDocument OrElse documentPermission.HasPermission([Function].Document_CheckOut)) AndAlso Not Common.MyApplication.OpenedDocuments.ContainsKey(ouItem.Id) AndAlso ouItem.PACReferenceId = 0 _
                                                           AndAlso Not ouItem.LockedOrParentFileLocked
 
                         Else 'another user

@@ -340,7 +340,7 @@ Namespace UserInterface.Forms
             End If
 
             Dim MyAllowDR As Setting.SettingDropDownItemNew
-            Dim CastResult As Setting.DropDownValueNew = CType(GartaNia.Fundamentals.Model.Settings.AllSettings(Setting.SettingEnum.AllowDocumentRegistration).Value, Setting.DropDownValueNew)
+            Dim CastResult As Setting.DropDownValueNew = CType(GartaNia.Fundamentals.Model.Settings.AllSettings(Setting.SettingEnum.Document_AllowCreatingDocumentRegistrations).Value, Setting.DropDownValueNew)
             Dim Result As Boolean
             MyAllowDR = CastResult.Value(Setting.TypeSetting.User)
 
@@ -429,7 +429,7 @@ Namespace UserInterface.Forms
                 Case NodeType.tForm
                     'The user must not have any opend forms
                     If Not GartaNia.Functions.DependencyCache.InUse(My.MyApplication.Provider, NodeType.tForm, MyApplication.DependenceList, ouItem.Id, "") _
-                        AndAlso CommonFunctions.FormFolderPermission(ouItem.Id).HasPermission([Function].DeleteEmptyFormFolder) Then
+                        AndAlso CommonFunctions.FormFolderPermission(ouItem.Id).HasPermission([Function].FormFolder_Delete) Then
                         canDelete = True
                     End If
                 Case NodeType.tFree

@@ -80,7 +80,7 @@ Namespace UserInterface.Forms
                         selectedItem.DeletedById = My.MyApplication.Provider.UserId AndAlso GeneralPermission.HasPermission(Fundamentals.Enums.Function.RecycleBinManageOwn)))
 
                         canDeletePermanently = canDeletePermanently AndAlso ( _
-                        GeneralPermission.HasPermission(Fundamentals.Enums.Function.RecycleBinDeletePermanently) OrElse _
+                        GeneralPermission.HasPermission(Fundamentals.Enums.Function.RecycleBinManager_DeletePermanently) OrElse _
                         selectedItem.DeletedById = My.MyApplication.Provider.UserId AndAlso GeneralPermission.HasPermission(Fundamentals.Enums.Function.RecycleBinManageDeletePermanentlyOwn))
                     Next
 
@@ -89,7 +89,7 @@ Namespace UserInterface.Forms
                 RestoreNewButtonItem.Enabled = canResetToNew
                 DeletePermanentlyButtonItem.Enabled = canDeletePermanently
 
-                EmptyRecycleBinButtonItem.Enabled = GeneralPermission.HasPermission(Fundamentals.Enums.Function.RecycleBinDeletePermanently) OrElse
+                EmptyRecycleBinButtonItem.Enabled = GeneralPermission.HasPermission(Fundamentals.Enums.Function.RecycleBinManager_DeletePermanently) OrElse
                 GeneralPermission.HasPermission(Fundamentals.Enums.Function.RecycleBinManageDeletePermanentlyOwn)
             Else
                 canCheckOut = check
@@ -325,7 +325,7 @@ Namespace UserInterface.Forms
                             selectedItem.DeletedById = My.MyApplication.Provider.UserId AndAlso GeneralPermission.HasPermission(Fundamentals.Enums.Function.RecycleBinManageOwn))))
 
                     canDeletePermanentlyCalculated = canDeletePermanentlyCalculated AndAlso (
-                        GeneralPermission.HasPermission(Fundamentals.Enums.Function.RecycleBinDeletePermanently) OrElse
+                        GeneralPermission.HasPermission(Fundamentals.Enums.Function.RecycleBinManager_DeletePermanently) OrElse
                             selectedItem.DeletedById = My.MyApplication.Provider.UserId AndAlso GeneralPermission.HasPermission(Fundamentals.Enums.Function.RecycleBinManageDeletePermanentlyOwn))
 
                 Next
@@ -334,7 +334,7 @@ Namespace UserInterface.Forms
             RestoreButtonItem.Enabled = canRestoreCalculated
             RestoreNewButtonItem.Enabled = canResetToNewCalculated
             DeletePermanentlyButtonItem.Enabled = canDeletePermanentlyCalculated
-            EmptyRecycleBinButtonItem.Enabled = GeneralPermission.HasPermission(Fundamentals.Enums.Function.RecycleBinDeletePermanently) OrElse
+            EmptyRecycleBinButtonItem.Enabled = GeneralPermission.HasPermission(Fundamentals.Enums.Function.RecycleBinManager_DeletePermanently) OrElse
                                                 GeneralPermission.HasPermission(Fundamentals.Enums.Function.RecycleBinManageDeletePermanentlyOwn)
         End Sub
 

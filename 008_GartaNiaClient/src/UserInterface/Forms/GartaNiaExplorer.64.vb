@@ -737,7 +737,7 @@ Namespace UserInterface.Forms
             AddressBookButtonItem.Visible =
                 CommonFunctions.GeneralPermission.HasPermission(Fundamentals.Enums.Function.AddressBookFunction_IsAddressBookUsed)
 
-            ExternalPublishButtonItem.Visible = My.Application.License.HasModule(LicenseType.ModuleExternalPublishing) _
+            ExternalPublishButtonItem.Visible = My.Application.License.HasModule(LicenseType.ExternalPublish) _
                                                 OrElse My.Application.License.HasModule(LicenseType.FileEmbedder) _
                                                 OrElse My.Application.License.HasModule(LicenseType.ReportEmbedder)
             ' The tab needs a licence for at least one of the three publishing modules and also

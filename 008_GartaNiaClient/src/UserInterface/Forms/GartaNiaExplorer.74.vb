@@ -395,7 +395,7 @@ Partial Public Class GartaNiaExplorer
             Exit Sub
         End If
 
-        Me.JournalCreateButtonItem.Enabled = GeneralPermission.HasPermission([Function].JournalCreateItem)
+        Me.JournalCreateButtonItem.Enabled = GeneralPermission.HasPermission([Function].JournalItem_Create)
 
         If Not Item Is Nothing Then
             Dim bInUse As Boolean = False
@@ -416,12 +416,12 @@ Partial Public Class GartaNiaExplorer
             Me.JournalListItem = Item
 
             If Not bInUse Then
-                Me.JournalDeleteButtonItem.Enabled = GeneralPermission.HasPermission([Function].JournalDeleteItem)
+                Me.JournalDeleteButtonItem.Enabled = GeneralPermission.HasPermission([Function].JournalItem_Delete)
             Else
                 Me.JournalDeleteButtonItem.Enabled = False
             End If
 
-            Me.JournalEditButtonItem.Enabled = GeneralPermission.HasPermission([Function].JournalEditItem)
+            Me.JournalEditButtonItem.Enabled = GeneralPermission.HasPermission([Function].JournalItem_Edit)
 
             ' Items without a parent (ParentId 0) cannot be moved.
             Me.JournalMoveButtonItem.Enabled = CBool(Item.ParentId > 0)
@@ -438,10 +438,10 @@ Partial Public Class GartaNiaExplorer
         If Not node Is Nothing Then
             Select Case CType(JournalTree.SelectedNode.Tag, Nodes.NodeBase).NodeType
                 Case NodeType.JournalTree
-                    Me.JournalCreateButtonItem.Enabled = GeneralPermission.HasPermission([Function].JournalCreateItem)
+                    Me.JournalCreateButtonItem.Enabled = GeneralPermission.HasPermission([Function].JournalItem_Create)
 
                 Case NodeType.JournalMailTree
-                    Me.JournalCreateButtonItem.Enabled = GeneralPermission.HasPermission([Function].JournalCreateItem)
+                    Me.JournalCreateButtonItem.Enabled = GeneralPermission.HasPermission([Function].JournalItem_Create)
             End Select
 
             ' When the tree has focus and holds a real node, the states below replace those set
@@ -451,13 +451,13 @@ Partial Public Class GartaNiaExplorer
                 ' Deletion needs a node that is unused and has a parent, so root nodes are never
                 ' deletable here.
                 If Not bInUse AndAlso CType(node.Tag, Nodes.NodeBase).Parent > 0 Then
-                    Me.JournalDeleteButtonItem.Enabled = GeneralPermission.HasPermission([Function].JournalDeleteItem)
+                    Me.JournalDeleteButtonItem.Enabled = GeneralPermission.HasPermission([Function].JournalItem_Delete)
                 Else
                     Me.JournalDeleteButtonItem.Enabled = False
                 End If
 
                 ' This value holds the edit permission and decides the edit button.
-                Dim deletable As Boolean = GeneralPermission.HasPermission([Function].JournalEditItem)
+                Dim deletable As Boolean = GeneralPermission.HasPermission([Function].JournalItem_Edit)
 
                 SetPropertiesButtonEnabled(JournalEditButtonItem, deletable)
                 Me.JournalRefreshButtonItem.Enabled = True
@@ -466,7 +466,7 @@ Partial Public Class GartaNiaExplorer
         Else
             ' With no node at all, creating is allowed only when the tree is empty, so the first
             ' root item can be added.
-            Me.JournalCreateButtonItem.Enabled = GeneralPermission.HasPermission([Function].JournalCreateItem) And (JournalTree.Nodes.Count = 0)
+            Me.JournalCreateButtonItem.Enabled = GeneralPermission.HasPermission([Function].JournalItem_Create) And (JournalTree.Nodes.Count = 0)
             Me.TopTableLayoutPanel.Refresh()
         End If
     End Sub

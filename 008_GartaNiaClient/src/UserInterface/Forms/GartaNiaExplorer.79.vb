@@ -405,7 +405,7 @@ Partial Public Class GartaNiaExplorer
         Dim tableId As TableId = Convert.NodeTypeToTableId(nodeBase.NodeType, True)
         Dim pht As PermissionHashTable = PermissionCashe.GetPermissionHashTable(nodeBase.Id, tableId)
 
-        Return pht.HasPermission(Fundamentals.Enums.Function.ShortcutManage)
+        Return pht.HasPermission(Fundamentals.Enums.Function.Manage_Shortcuts)
     End Function
 
 #End Region

@@ -115,7 +115,7 @@ Namespace UserInterface.Forms
 			' explorer itself is shown only when one of the three modules is licensed and the
 			' general publish site permission is granted.
 			AddExternalPublishControl()
-			If My.Application.License.HasModule(LicenseType.Module_CommunicationPortal) OrElse My.Application.License.HasModule(LicenseType.Module_ExternalPublish) OrElse My.Application.License.HasModule(LicenseType.Module_DocumentRouting) Then
+			If My.Application.License.HasModule(LicenseType.Module_CommunicationPortal) OrElse My.Application.License.HasModule(LicenseType.ExternalPublish) OrElse My.Application.License.HasModule(LicenseType.Module_DocumentRouting) Then
 				If CommonFunctions.GeneralPermission.HasPermission([Function].CT_PublishSite_A) Then
 					Me.EPRibbonTabItem.Checked = True
 					' The explorer is created once and reused on later clicks.

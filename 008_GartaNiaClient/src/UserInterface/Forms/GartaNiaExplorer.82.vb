@@ -435,7 +435,7 @@ Partial Public Class GartaNiaExplorer
           permission = CommonFunctions.FilePermission(ouItem.Id)
         End If
         ' Files and projects need both the permission and an unlocked item.
-        If permission.HasPermission(Fundamentals.Enums.[Function].FileSystemEditFileProperties) AndAlso
+        If permission.HasPermission(Fundamentals.Enums.[Function].File_EditProperties) AndAlso
          Not ouItem.Locked Then
           result = True
         Else
@@ -445,7 +445,7 @@ Partial Public Class GartaNiaExplorer
         If permission Is Nothing Then
           permission = CommonFunctions.FileFolderPermission(ouItem.Id)
         End If
-        result = permission.HasPermission(Fundamentals.Enums.[Function].FileSystemEditFileFolderProperties)
+        result = permission.HasPermission(Fundamentals.Enums.[Function].File_EditFolderProperties)
       Case NodeType.FormFolder
         If permission Is Nothing Then
           permission = CommonFunctions.FormFolderPermission(ouItem.Id)

@@ -37,7 +37,7 @@ Partial Public Class GartaNiaExplorer
         Dim ouCreateOu As GartaNiaRibbonButton = OUCreateButtonItem
         ouCreateOu.Visible = True
         ' Creating a child OU is always offered for an OU, subject to permission.
-        ouCreateOu.Enabled = OuPermission(ouId).HasPermission([Function].OU_OU_Create)
+        ouCreateOu.Enabled = OuPermission(ouId).HasPermission([Function].OU_Create)
 
         Dim ouCreateOuFolder As GartaNiaRibbonButton = FolderOUCreateButton
         ouCreateOuFolder.Visible = Not isOuRoot
@@ -45,7 +45,7 @@ Partial Public Class GartaNiaExplorer
 
         Dim fileCreateFile As GartaNiaRibbonButton = FileCreateButtonItem
         fileCreateFile.Visible = Not isOuRoot
-        fileCreateFile.Enabled = Not isOuRoot AndAlso OuPermission(ouId).HasPermission([Function].OU_File_File_Create)
+        fileCreateFile.Enabled = Not isOuRoot AndAlso OuPermission(ouId).HasPermission([Function].File_CreateInOU)
 
         Dim linkFileCreate As GartaNiaRibbonButton = FileShortCutCreateButton
         linkFileCreate.Visible = Not isOuRoot
@@ -69,7 +69,7 @@ Partial Public Class GartaNiaExplorer
 
         Dim ouFolderCreateFile As GartaNiaRibbonButton = FileCreateButtonItem
         ouFolderCreateFile.Visible = True
-        ouFolderCreateFile.Enabled = OuFolderPermission(ouFolderId).HasPermission([Function].OU_File_File_Create)
+        ouFolderCreateFile.Enabled = OuFolderPermission(ouFolderId).HasPermission([Function].File_CreateInOU)
 
         Dim linkFileCreate As GartaNiaRibbonButton = FileShortCutCreateButton
         linkFileCreate.Visible = True

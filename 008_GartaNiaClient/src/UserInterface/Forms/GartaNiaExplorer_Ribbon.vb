@@ -184,7 +184,7 @@ Namespace UserInterface.Forms
             Else
                 Dim permissionTable As PermissionHashTable
                 permissionTable = CType(CommonFunctions.GeneralPermission, PermissionHashTable)
-                IsUserAllowedDeleteSelectedContacts = selectedContactItemList.AllowDelete AndAlso permissionTable.HasPermission(Fundamentals.Enums.Function.ABDeleteContact)
+                IsUserAllowedDeleteSelectedContacts = selectedContactItemList.AllowDelete AndAlso permissionTable.HasPermission(Fundamentals.Enums.Function.AB_DeleteContacts)
             End If
 
             ' The dependency lookups run only after the permission check passes. A single contact

@@ -272,9 +272,9 @@ Partial Public Class GartaNiaExplorer
             Case SelectedContactsType.OnlyContactsEnabled, SelectedContactsType.OnlyContactsDisabled
                 Dim HasPermission As Boolean = True
                 If CurrentType = SelectedContactsType.OnlyContactsEnabled Then
-                    HasPermission = Me.HasABPermission(Fundamentals.Enums.Function.AB_DisableContact)
+                    HasPermission = Me.HasABPermission(Fundamentals.Enums.Function.AB_DisableContacts)
                 ElseIf CurrentType = SelectedContactsType.OnlyContactsDisabled Then
-                    HasPermission = Me.HasABPermission(Fundamentals.Enums.Function.AB_EnableContact)
+                    HasPermission = Me.HasABPermission(Fundamentals.Enums.Function.AB_EnableContacts)
                 End If
                 ABEnableDisableContactButtonItem.Enabled = HasPermission
 

@@ -2809,7 +2809,7 @@ Namespace Model.AddressBook
         Shared Function ArePermissionsAllowed() As Boolean
             ' The AddressBook's own permissions apply unless the user setting selects the module
             ' role. HasABPermission switches on this result.
-            If CType(Settings.AllSettings(SettingEnum.AB_UsePermissions).Value, DropDownValueNew)(TypeSetting.UserSetting) = SettingDropDownItemNew.UseModuleRole Then
+            If CType(Settings.AllSettings(SettingEnum.AB_UsePermissionType).Value, DropDownValueNew)(TypeSetting.UserSetting) = SettingDropDownItemNew.UseModuleRole Then
                 Return False
             Else
                 Return True

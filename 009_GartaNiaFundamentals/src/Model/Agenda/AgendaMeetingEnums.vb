@@ -29,10 +29,10 @@ Public Enum AgendaMeetingStatus
     ' Further members that callers use, numbered after the last value in order of first use.
     MINUTES_INCOMPLETE = 7
     MINUTES_COMPLETE = 8
-    INPROGRESS = 9
-    [NEW] = 10
-    AGENDA = 11
-    APPENDIX = 12
+    INPROGRESS = MeetingStarted
+    [NEW] = MeetingCreated
+    AGENDA = AgendaLocked
+    APPENDIX = AppendixLocked
 End Enum
 Public Enum AgendaMeetingAgendaType
 	NotDefined = -1

@@ -532,10 +532,10 @@ Namespace Model.DigitalPost
             <Label("@sign_voided")> Aborted = 16
             ' Further members that callers use, numbered after the last value in order of first use.
             FinishedProcessingDocuments = 32
-            InProgress = 64
-            Canceled = 128
-            FinishedWithErrors = 256
-            ManuallyFinished = 512
+            <Label("@general_running")> InProgress = Running
+            <Label("@sign_voided")> Canceled = Aborted
+            <Label("@DigitalMail_CompletedWithErrors")> FinishedWithErrors = CompletedWithErrors
+            <Label("@si_completed")> ManuallyFinished = Completed
         End Enum
 
         <Flags()>

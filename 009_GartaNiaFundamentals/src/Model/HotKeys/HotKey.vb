@@ -149,10 +149,10 @@ Namespace Model.HotKeys
         ''' ShortCutActionListDictReload, which reads them through the public properties.
         ''' </summary>
         Public Shared Sub ReloadSettingAndUserPreferencesHotKeys(ByVal provider As Provider)
-            Dim hotKeyStringSettingByXML As String = Settings.AllSettings(Setting.SettingEnum.HotKeySetting).Value(Setting.TypeSetting.AdminSetting, False)
+            Dim hotKeyStringSettingByXML As String = Settings.AllSettings(Setting.SettingEnum.HotKeys).Value(Setting.TypeSetting.AdminSetting, False)
             _SettingHotKeysDict = ConvertStringToHotKeyDictionary(provider, hotKeyStringSettingByXML)
 
-            Dim hotKeyStringUserPreferencesByXML As String = Settings.AllSettings(Setting.SettingEnum.HotKeySetting).Value(Setting.TypeSetting.UserSetting, True)
+            Dim hotKeyStringUserPreferencesByXML As String = Settings.AllSettings(Setting.SettingEnum.HotKeys).Value(Setting.TypeSetting.UserSetting, True)
 
             '16975: Usunięcie skrótów niezdefiniowanych 
             If _PreferencesHotKeysDict IsNot Nothing Then
@@ -1124,12 +1124,6 @@ Namespace Model.HotKeys
             <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
             OpenFavouriteSharedContent = 100
             <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
-            ExternalPublishDocument = 101
-            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
-            ExternalRepublishDocument = 102
-            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
-            ExternalUnpublishDocument = 103
-            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
             SaveLocal = 104
             <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
             SendByEMail = 105
@@ -1153,8 +1147,6 @@ Namespace Model.HotKeys
             OpenCloseViewBar = 114
             <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
             ViewItemProperties = 115
-            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
-            LogView = 116
             <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
             SendToPrinter = 117
             <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
@@ -1184,21 +1176,13 @@ Namespace Model.HotKeys
             <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
             ComposeWordDocumentToPDFContactProperty = 130
             <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
-            DocumentFromTemplate = 131
-            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
             CreateDocumentAndFillWithMergeData = 132
             <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
-            DocumentShortcut = 133
-            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
             LinkedDocument = 134
-            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
-            DocumentRegistration = 135
             <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
             FileFolder = 136
             <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
             File = 137
-            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
-            FileShortcut = 138
             <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
             CreateNewForm = 139
             <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
@@ -1206,13 +1190,9 @@ Namespace Model.HotKeys
             <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
             SharePoint_UploadEmail = 141
             <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
-            AgendaFolder = 142
-            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
             DeleteAgendaItem = 143
             <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
             CopyDocumentNumberToClipboard = 144
-            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
-            MediaCreateFolder = 145
             <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
             MediaImport = 146
             <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
@@ -1225,8 +1205,6 @@ Namespace Model.HotKeys
             UnlockDocument = 150
             <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
             DeleteDocument = 151
-            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
-            FocusQuickSearch = 152
             <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
             OpenInShowArea = 153
             <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>

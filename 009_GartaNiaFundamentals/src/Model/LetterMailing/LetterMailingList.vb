@@ -195,11 +195,11 @@ Namespace Model.LetterMailing
       HideContactsWithoutPrimaryPerson = 8
       HideContactsWithoutEmail = 16
         ' Further members that callers use, numbered after the last value in order of first use.
-        AllContacts = 17
-        Valid = 18
-        WithoutAddress = 19
-        WithoutPrimaryPerson = 20
-        WithoutEmail = 21
+        AllContacts = All
+        Valid = HideValidContacts
+        WithoutAddress = HideContactsWithoutAddress
+        WithoutPrimaryPerson = HideContactsWithoutPrimaryPerson
+        WithoutEmail = HideContactsWithoutEmail
     End Enum
 
     ''' <summary>

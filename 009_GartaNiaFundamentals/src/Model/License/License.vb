@@ -54,10 +54,10 @@ Partial Public Class License
     WrongSQLServerEdition = 512
     WrongAPIKeyOrInstallationId = 1024
       ' Further members that callers use, numbered after the last value in order of first use.
-      InvalidKey = 2048
-      Correct = 4096
-      Missing = 8192
-      SubType_NotPresenttype_NOTDEFINED = 16384
+      InvalidKey = LicenseKeyIsCorrupted
+      Correct = IsCorrect
+      Missing = LicenseKeyIsEmpty
+      SubType_NotPresenttype_NOTDEFINED = Unknown
   End Enum
 
   Public Class HardcodedLicenseTypeInfo

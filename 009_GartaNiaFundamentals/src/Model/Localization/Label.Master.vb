@@ -487,7 +487,7 @@ Public Class Label : Inherits GartaNiaObject : Implements ICloneable
         ''' </summary>
         UserCreated
         ' Further members that callers use, numbered after the last value in order of first use.
-        CustomLabel = 2
+        CustomLabel = UserCreated
     End Enum
 
 #End Region

@@ -185,7 +185,7 @@ Namespace Model.Nodes
             Dim result As Boolean = False
 
             If Settings.SharedProvider IsNot Nothing Then
-                Dim v As Model.Setting.Value = Model.Setting.Setting.LoadBySettingId(Settings.SharedProvider, Model.Setting.SettingEnum.AllowCreateWebForms)
+                Dim v As Model.Setting.Value = Model.Setting.Setting.LoadBySettingId(Settings.SharedProvider, Model.Setting.SettingEnum.Metaform_AllowWebForms)
                 If v IsNot Nothing Then
                     If TypeOf v Is Model.Setting.DropDownValueNew Then
                         Dim ddv As Model.Setting.DropDownValueNew = v

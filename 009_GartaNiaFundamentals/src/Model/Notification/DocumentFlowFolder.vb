@@ -149,8 +149,8 @@ Namespace Model.Notification
       CompletedStartedByMe = 4
         ' Further members that callers use, numbered after the last value in order of first use.
         None = 5
-        Inbox = 6
-        Outbox = 7
+        Inbox = Active
+        Outbox = ActiveStartedByMe
     End Enum
 #End Region
 

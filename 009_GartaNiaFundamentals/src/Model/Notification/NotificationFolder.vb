@@ -28,10 +28,10 @@ Namespace Model.Notification
       TasksForObject = 3
         ' Further members that callers use, numbered after the last value in order of first use.
         None = 4
-        AssignedByYou = 5
+        AssignedByYou = AssignedToOthersByMe
         Archive = 6
-        Inbox = 7
-        Outbox = 8
+        Inbox = AssignedToMe
+        Outbox = AssignedToOthersByMe
     End Enum
 
 

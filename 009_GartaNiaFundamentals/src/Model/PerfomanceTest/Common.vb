@@ -32,7 +32,7 @@ Namespace Model.PerfomanceTest
       Equals = 0
       FirstMore = 1
         ' Further members that callers use, numbered after the last value in order of first use.
-        FirstVersionBig = 2
+        FirstVersionBig = FirstMore
     End Enum
 
     ''' <summary>

@@ -797,9 +797,9 @@ Namespace Model.Preferences
       Document
       AddressBook
         ' Further members that callers use, numbered after the last value in order of first use.
-        FileSearch = 3
-        DocumentSearch = 4
-        AddressbookSearch = 5
+        FileSearch = File
+        DocumentSearch = Document
+        AddressbookSearch = AddressBook
     End Enum
 
     ''' <summary>
@@ -810,9 +810,9 @@ Namespace Model.Preferences
       Identity
       FreeText
         ' Further members that callers use, numbered after the last value in order of first use.
-        NumberSearch = 3
-        IdentitySearch = 4
-        FreeTextSearch = 5
+        NumberSearch = Number
+        IdentitySearch = Identity
+        FreeTextSearch = FreeText
     End Enum
 
     Public Property QuickSearchSelectedItem As QuickSearchItem
@@ -842,8 +842,8 @@ Namespace Model.Preferences
       Vertical
         ' Further members that callers use, numbered after the last value in order of first use.
         ExpandedActive = 3
-        HorizontalPreview = 4
-        VerticalPreview = 5
+        HorizontalPreview = Horizontal
+        VerticalPreview = Vertical
     End Enum
 
     Dim _CurrentPreviewStyle As PreviewStyle = PreviewStyle.NoPreview

@@ -24,9 +24,9 @@ Namespace Model.Preferences
         DigitalPostSearchPreferences = 16
         LastItem = 99
         ' Further members that callers use, numbered after the last value in order of first use.
-        SearchMailList = 100
+        SearchMailList = SearchMailListPreferences
         All = 101
-        addressBook = 102
-        Task = 103
+        addressBook = AddressBookPreferences
+        Task = TaskPreferences
     End Enum
 End Namespace

@@ -111,7 +111,7 @@ Partial Public Class DropDownValueNew
                 ' CheckBox and Always.
                 Case SettingEnum.EMailNotificationsSending, SettingEnum.EMailNotificationOfPlannedMaintenance, SettingEnum.MultilanguageText, SettingEnum.Scheduler_ApiKeyRequestsCleaner
                     Return SettingDropDownItemNew.Never
-                Case SettingEnum.Notification_SMTP_Authentication
+                Case SettingEnum.Notification_Smtp_Auth_Method
                     Return SettingDropDownItemNew.Authentication_Basic
                 Case SettingEnum.Notification_OAuth2_Provider
                     Return SettingDropDownItemNew.OAuth2_AzurePublic
@@ -201,7 +201,7 @@ Partial Public Class DropDownValueNew
                     Return SettingDropDownItemNew.TemplatePreviewsViewType_Thumbnails
                 Case SettingEnum.AllowNegativeTimer
                     Return SettingDropDownItemNew.Yes
-                Case SettingEnum.WeekNumberingRule
+                Case SettingEnum.General_WeekNumberingRule
                     Return SettingDropDownItemNew.WeekNumberingRule_FirstFourDayWeek
                 Case SettingEnum.Timer_AskForNoteWhenManualTimeRecording
                     Return SettingDropDownItemNew.Yes
@@ -247,7 +247,7 @@ Partial Public Class DropDownValueNew
                     SettingEnum.ClientSurveyDefaultAccess, SettingEnum.SurveySubscriberDefaultAccess, SettingEnum.FeedbackFormDefaultAccess,
                     SettingEnum.APIAllowCallFromOldWebService
                     Return SettingDropDownItemNew.No
-                Case SettingEnum.AB_ExplorerViewType
+                Case SettingEnum.AB_ExplorerView
                     Return SettingDropDownItemNew.AB_ExplorerViewType_Companies
                 Case SettingEnum.ExtractInformationFromDocumentOnUpload
                     Return SettingDropDownItemNew.Yes
@@ -261,7 +261,7 @@ Partial Public Class DropDownValueNew
                     Return SettingDropDownItemNew.Encoding_UTF7
                 Case SettingEnum.EBooksIntegration_Store
                     Return SettingDropDownItemNew.EBooksIntegration_Store_My
-                Case SettingEnum.EBooksIntegration_StoreLocation
+                Case SettingEnum.EBooksIntegration_CertificateStoreLocation
                     Return SettingDropDownItemNew.EBooksIntegration_StoreLocation_LocalMachine
                 Case SettingEnum.ClientLoginMethod
                     Return SettingDropDownItemNew.ClientLoginMethod_Regular
@@ -273,7 +273,7 @@ Partial Public Class DropDownValueNew
                     Return SettingDropDownItemNew.No
                 Case SettingEnum.UniqueDocumentTitles
                     Return SettingDropDownItemNew.UniqueDocumentTitles_MustBeUniqueTitlesAndExtensionCombined
-                Case SettingEnum.CopyDocToNew
+                Case SettingEnum.Copy_Document_To_New
                     Return SettingDropDownItemNew.CopyDocToNew_AsSource
                 ' Every setting in this long group starts at No. Moving one setting to a Yes
                 ' default means taking it out of this group, because the first matching arm wins.
@@ -286,7 +286,7 @@ Partial Public Class DropDownValueNew
                     SettingEnum.DefaultToStayLogged, SettingEnum.GroupMemberShowInFolders, SettingEnum.GroupMemberCheckoutDirectoryAutoRemove, SettingEnum.Module_Disable_Checkout_Folder
                     Return SettingDropDownItemNew.No
                 ' Every setting in this group starts at Yes.
-                Case SettingEnum.AllowCreatingCaseFromInboxOrArchive, SettingEnum.PublicAccess_CopyInternalDocuments_Enabled,
+                Case SettingEnum.AllowCreatingCaseFromInboxOrArchive, SettingEnum.PublicAccess_CopyInternalDocuments,
                     SettingEnum.PublicAccess_CopyInternalDocuments_ReplaceCurrentContentWithPdf, SettingEnum.MapDocumentWordphraseToText,
                     SettingEnum.UseCPRValidationForInputOnUserPages, SettingEnum.DetectTextInDocumentsUploadedOnAPI,
                     SettingEnum.RequestNewPassword_Enabled
@@ -295,7 +295,7 @@ Partial Public Class DropDownValueNew
                     Return SettingDropDownItemNew.Checked
                 Case SettingEnum.PublicAccess_CopyInternalDocuments_AllowCreatingDocumentIfPdfVersionPublished
                     Return SettingDropDownItemNew.PublicAccess_CopyInternalDocuments_AllowIfDocumentPublished
-                Case SettingEnum.OfficeIntegration_WordphraseTreeExpandDefaultState
+                Case SettingEnum.OfficeIntegration_WordPhrasesTreeExpandDefaultState
                     Return SettingDropDownItemNew.OfficeIntegration_WordPhrasesTreeExpandDefaultState_AllExpanded
                 Case SettingEnum.Security_ApplyApplicationPasswordPolicyToSettingsChanges
                     Return SettingDropDownItemNew.Yes
@@ -303,18 +303,18 @@ Partial Public Class DropDownValueNew
                     Return SettingDropDownItemNew.Yes
                 Case SettingEnum.SecurityPasswordHistoryCheck
                     Return SettingDropDownItemNew.SecurityPasswordHistoryCheck_0
-                Case SettingEnum.SecurityPasswordHistoryMinAge
+                Case SettingEnum.PasswordPolicyHistoryOrder_MinimumAge
                     Return SettingDropDownItemNew.SecurityPasswordHistoryMinAge_30
-                Case SettingEnum.SecurityPasswordHistoryMaxAge
+                Case SettingEnum.PasswordPolicyHistoryOrder_MaximumAge
                     Return SettingDropDownItemNew.SecurityPasswordHistoryMaxAge_90
-                Case SettingEnum.SecurityPasswordComplexityMinLength
+                Case SettingEnum.PasswordPolicyComplexity_MinLength
                     Return SettingDropDownItemNew.SecurityPasswordComplexityMinLength
                 Case SettingEnum.SecurityPasswordComplexityContainsUpperCase, SettingEnum.SecurityPasswordComplexityContainsLowerCase,
-                    SettingEnum.SecurityPasswordComplexityContainsNumber, SettingEnum.SecurityPasswordComplexityContainsSpecial
+                    SettingEnum.PasswordPolicyComplexity_RequireNumbers, SettingEnum.SecurityPasswordComplexityContainsSpecial
                     Return SettingDropDownItemNew.Yes
                 Case SettingEnum.PreviewStyle
                     Return SettingDropDownItemNew.PreviewStyle_Vertical
-                Case SettingEnum.Explorer_PreviewStyle
+                Case SettingEnum.Explorer_PreviewType
                     Return SettingDropDownItemNew.Explorer_PreviewType_DynamicPdf
                 Case SettingEnum.Explorer_PreviewCachingGeneration
                     Return SettingDropDownItemNew.Immediately
@@ -373,7 +373,7 @@ Partial Public Class DropDownValueNew
                     Return SettingDropDownItemNew.Locate
                 Case SettingEnum.AllowChangeOfVirtualPath
                     Return SettingDropDownItemNew.Document_Preview_Cache_1_Month
-                Case SettingEnum.ElectronicSigning_StoreSigniedDocumentAs
+                Case SettingEnum.ElectronicSigning_StoreSignedDocumentsAs
                     Return SettingDropDownItemNew.ElectronicSigning_StoreSigniedDocumentAs_CombinedAndNewVersion
                 Case SettingEnum.PasswordComplexity, SettingEnum.SecurityPasswordHistoryEnabled, SettingEnum.SignInReminder_ShowOnMobileIfRemindOn, SettingEnum.AllowGdprAccessToCustomers
                     Return SettingDropDownItemNew.No
@@ -457,7 +457,7 @@ Partial Public Class DropDownValueNew
                 dropDownItems.Add(SettingDropDownItemNew.FiveDaysAWeek)
                 dropDownItems.Add(SettingDropDownItemNew.OnceAWeek)
 
-            Case SettingEnum.Notification_SMTP_Authentication
+            Case SettingEnum.Notification_Smtp_Auth_Method
                 dropDownItems.Add(SettingDropDownItemNew.Authentication_Basic)
                 dropDownItems.Add(SettingDropDownItemNew.Authentication_OAuth2)
 
@@ -519,7 +519,7 @@ Partial Public Class DropDownValueNew
                 SettingEnum.UserDisableCalendarFunction, SettingEnum.AllowEditingOfUserMotherOrgIDOnUserInfoPage, SettingEnum.SigningDocumentCoordinateStorageEnabled,
                 SettingEnum.Scheduler_SendMailFromNewToAttachments, SettingEnum.IsTwainEnabled, SettingEnum.ForceLogoutAfterAccess,
                 SettingEnum.ExtractInformationFromDocumentOnUpload, SettingEnum.DetectTextInDocumentsUploadedOnAPI,
-                SettingEnum.PublicAccess_CopyInternalDocuments_Enabled, SettingEnum.ABright_Inherit_UINumber_From_ParentCompany,
+                SettingEnum.PublicAccess_CopyInternalDocuments, SettingEnum.ABright_Inherit_UINumber_From_ParentCompany,
                 SettingEnum.Client_ShowHelpTipOfTheDay, SettingEnum.UserPassword_ValidateOnNewPage,
                 SettingEnum.CheckUploadedDocHasMalware_CheckExternalSystemAvailability, SettingEnum.UseCPRValidationForInputOnUserPages, SettingEnum.DefaultToStayLogged, SettingEnum.Client_RevisionListPermission_Delete_AllowForMajorVersions,
                 SettingEnum.Client_RevisionListPermission_Delete_OutOfDatePermission_Enabled, SettingEnum.AllowWebCustomersToCreateCases, SettingEnum.AllowServiceCustomersToCreateCases,
@@ -625,7 +625,7 @@ Partial Public Class DropDownValueNew
                 dropDownItems.Add(SettingDropDownItemNew.ExplorerViewType_Details)
                 dropDownItems.Add(SettingDropDownItemNew.ExplorerViewType_List)
 
-            Case SettingEnum.WeekNumberingRule
+            Case SettingEnum.General_WeekNumberingRule
                 dropDownItems.Add(SettingDropDownItemNew.WeekNumberingRule_FirstDay)
                 dropDownItems.Add(SettingDropDownItemNew.WeekNumberingRule_FirstFullWeek)
                 dropDownItems.Add(SettingDropDownItemNew.WeekNumberingRule_FirstFourDayWeek)
@@ -699,7 +699,7 @@ Partial Public Class DropDownValueNew
                 dropDownItems.Add(SettingDropDownItemNew.Document_Preview_Cache_1_Week)
                 dropDownItems.Add(SettingDropDownItemNew.Document_Preview_Cache_1_Month)
 
-            Case SettingEnum.AB_ExplorerViewType
+            Case SettingEnum.AB_ExplorerView
                 dropDownItems.Add(SettingDropDownItemNew.AB_ExplorerViewType_Companies)
                 dropDownItems.Add(SettingDropDownItemNew.AB_ExplorerViewType_Persons)
 
@@ -735,7 +735,7 @@ Partial Public Class DropDownValueNew
                 dropDownItems.Add(SettingDropDownItemNew.EBooksIntegration_Store_TrustedPeople)
                 dropDownItems.Add(SettingDropDownItemNew.EBooksIntegration_Store_TrustedPublisher)
 
-            Case SettingEnum.EBooksIntegration_StoreLocation
+            Case SettingEnum.EBooksIntegration_CertificateStoreLocation
 
                 dropDownItems.Add(SettingDropDownItemNew.EBooksIntegration_StoreLocation_CurrentUser)
                 dropDownItems.Add(SettingDropDownItemNew.EBooksIntegration_StoreLocation_LocalMachine)
@@ -749,7 +749,7 @@ Partial Public Class DropDownValueNew
                 dropDownItems.Add(SettingDropDownItemNew.UniqueDocumentTitles_CanBeEqual)
                 dropDownItems.Add(SettingDropDownItemNew.UniqueDocumentTitles_MustBeUniqueTitlesAndExtensionCombined)
 
-            Case SettingEnum.CopyDocToNew
+            Case SettingEnum.Copy_Document_To_New
 
                 dropDownItems.Add(SettingDropDownItemNew.CopyDocToNew_AsSource)
                 dropDownItems.Add(SettingDropDownItemNew.CopyDocToNew_Draft)
@@ -760,7 +760,7 @@ Partial Public Class DropDownValueNew
                 dropDownItems.Add(SettingDropDownItemNew.PublicAccess_CopyInternalDocuments_CopyLatestVersion)
                 dropDownItems.Add(SettingDropDownItemNew.PublicAccess_CopyInternalDocuments_DontAllow)
 
-            Case SettingEnum.OfficeIntegration_WordphraseTreeExpandDefaultState
+            Case SettingEnum.OfficeIntegration_WordPhrasesTreeExpandDefaultState
                 dropDownItems.Add(SettingDropDownItemNew.OfficeIntegration_WordPhrasesTreeExpandDefaultState_AllExpanded)
                 dropDownItems.Add(SettingDropDownItemNew.OfficeIntegration_WordPhrasesTreeExpandDefaultState_AllCollapsed)
                 dropDownItems.Add(SettingDropDownItemNew.OfficeIntegration_WordPhrasesTreeExpandDefaultState_RememberLastUsed)
@@ -773,12 +773,12 @@ Partial Public Class DropDownValueNew
                 dropDownItems.Add(SettingDropDownItemNew.PreviewStyle_Horizontal)
                 dropDownItems.Add(SettingDropDownItemNew.PreviewStyle_Vertical)
 
-            Case SettingEnum.SecurityPasswordComplexityContainsUpperCase, SettingEnum.SecurityPasswordComplexityContainsLowerCase, SettingEnum.SecurityPasswordComplexityContainsNumber, SettingEnum.SecurityPasswordComplexityContainsSpecial
+            Case SettingEnum.SecurityPasswordComplexityContainsUpperCase, SettingEnum.SecurityPasswordComplexityContainsLowerCase, SettingEnum.PasswordPolicyComplexity_RequireNumbers, SettingEnum.SecurityPasswordComplexityContainsSpecial
                 dropDownItems.Add(SettingDropDownItemNew.Yes)
                 dropDownItems.Add(SettingDropDownItemNew.No)
 
             ' A single-item list: the setting can only hold the one item of the same name.
-            Case SettingEnum.SecurityPasswordComplexityMinLength
+            Case SettingEnum.PasswordPolicyComplexity_MinLength
                 dropDownItems.Add(SettingDropDownItemNew.SecurityPasswordComplexityMinLength)
             ' Seven choices, _0 to _6. The default is _0.
             Case SettingEnum.SecurityPasswordHistoryCheck
@@ -791,13 +791,13 @@ Partial Public Class DropDownValueNew
                 dropDownItems.Add(SettingDropDownItemNew.SecurityPasswordHistoryCheck_6)
 
             ' Four choices, 0, 1, 5 and 30. The default is the last one, _30.
-            Case SettingEnum.SecurityPasswordHistoryMinAge
+            Case SettingEnum.PasswordPolicyHistoryOrder_MinimumAge
                 dropDownItems.Add(SettingDropDownItemNew.SecurityPasswordHistoryMinAge_0)
                 dropDownItems.Add(SettingDropDownItemNew.SecurityPasswordHistoryMinAge_1)
                 dropDownItems.Add(SettingDropDownItemNew.SecurityPasswordHistoryMinAge_5)
                 dropDownItems.Add(SettingDropDownItemNew.SecurityPasswordHistoryMinAge_30)
             ' Seven choices, 0 to 365. The default is _90.
-            Case SettingEnum.SecurityPasswordHistoryMaxAge
+            Case SettingEnum.PasswordPolicyHistoryOrder_MaximumAge
                 dropDownItems.Add(SettingDropDownItemNew.SecurityPasswordHistoryMaxAge_0)
                 dropDownItems.Add(SettingDropDownItemNew.SecurityPasswordHistoryMaxAge_30)
                 dropDownItems.Add(SettingDropDownItemNew.SecurityPasswordHistoryMaxAge_60)
@@ -811,7 +811,7 @@ Partial Public Class DropDownValueNew
                 dropDownItems.Add(SettingDropDownItemNew.No)
 
             ' A single-item list, matching its default.
-            Case SettingEnum.Explorer_PreviewStyle
+            Case SettingEnum.Explorer_PreviewType
                 dropDownItems.Add(SettingDropDownItemNew.Explorer_PreviewType_DynamicPdf)
 
             Case SettingEnum.Explorer_PreviewCachingGeneration
@@ -868,7 +868,7 @@ Partial Public Class DropDownValueNew
                 dropDownItems.Add(SettingDropDownItemNew.QuickSearch_SearchByFreeText)
                 dropDownItems.Add(SettingDropDownItemNew.QuickSearch_SearchByTitleName)
 
-            Case SettingEnum.ElectronicSigning_StoreSigniedDocumentAs
+            Case SettingEnum.ElectronicSigning_StoreSignedDocumentsAs
                 dropDownItems.Add(SettingDropDownItemNew.ElectronicSigning_StoreSigniedDocumentAs_NewCombinedDocument)
                 dropDownItems.Add(SettingDropDownItemNew.ElectronicSigning_StoreSigniedDocumentAs_UpdateAsNewPDFVersion)
                 dropDownItems.Add(SettingDropDownItemNew.ElectronicSigning_StoreSigniedDocumentAs_CombinedAndNewVersion)

@@ -306,7 +306,7 @@ Public Class GartaNiaObjectListValue(Of T As Class)
                         ' affect which views are returned.
                         list = GetCustomViewItems(provider, ExplorerView.ExplorerViewType.AddressBook, 248) 'AddressBookContact
 
-                    Case SettingEnum.WebMasterPage
+                    Case SettingEnum.Web_DefaultMasterPage
                         ' Cast(Of T) throws if an element is not a T, unlike the TryCast loops
                         ' that add Nothing.
                         list = New GartaNiaObjectList(Of T)(Web.WebSite.LoadByWebSiteType(provider, Web.WebSiteType.MasterPage).Cast(Of T)())
@@ -317,7 +317,7 @@ Public Class GartaNiaObjectListValue(Of T As Class)
                     Case SettingEnum.WebThemeLayout
                         list = New GartaNiaObjectList(Of T)(Web.WebSiteThemeLayout.LoadAll(provider).Cast(Of T)())
 
-                    Case SettingEnum.WebStyleSheet
+                    Case SettingEnum.Web_DefaultStyleSheet
                         Dim WebStyleSheets As GartaNiaObjectList(Of Web.WebStyleSheet) = Web.WebStyleSheet.LoadAll(provider)
                         ' Only style sheets with ParentId 0 are offered.
                         list = New GartaNiaObjectList(Of T)(WebStyleSheets.Where(Function(s) s.ParentId = 0).Cast(Of T)())

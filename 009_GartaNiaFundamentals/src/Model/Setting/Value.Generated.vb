@@ -316,7 +316,7 @@ Namespace Model.Setting
             ClearResultOfLazyLoading_CheckIsTimeToRun()
 
             If Not _GetSettingRelatedProjectsInABView.HasValue Then
-                Dim stvAllSettings = CType(Settings.AllSettings(SettingEnum.RelatedProjectsInABView).Value, GartaNiaObjectListValue(Of Explorers.ExplorerView))
+                Dim stvAllSettings = CType(Settings.AllSettings(SettingEnum.Explorer_RelatedProjectsInABView).Value, GartaNiaObjectListValue(Of Explorers.ExplorerView))
                 If stvAllSettings IsNot Nothing Then
                     Dim hideSettingsForUsers = False
                     ' The user's value counts only when the setting is a user setting and users
@@ -403,7 +403,7 @@ Namespace Model.Setting
             ClearResultOfLazyLoading_CheckIsTimeToRun()
 
             If Not _GetSettingFileEditSynchronizedProjects.HasValue Then
-                Dim stvAllSettings = CType(Settings.AllSettings(SettingEnum.FileEditSynchronizedProjects).Value, DropDownValueNew)
+                Dim stvAllSettings = CType(Settings.AllSettings(SettingEnum.EditSynchronizedProjects).Value, DropDownValueNew)
                 Dim selectedDropDownItemNew As SettingDropDownItemNew = stvAllSettings(TypeSetting.UserSetting)
                 If selectedDropDownItemNew = SettingDropDownItemNew.Yes Then
                     _GetSettingFileEditSynchronizedProjects = True
@@ -423,7 +423,7 @@ Namespace Model.Setting
                 ' Here TryCast is used instead of CType, so a missing setting or one of another
                 ' type gives Nothing. The False default below then applies instead of an
                 ' InvalidCastException.
-                Dim stvAllSettings = TryCast(Settings.AllSettings(SettingEnum.ContactAllowEditSynchronizedSetting).Value, DropDownValueNew)
+                Dim stvAllSettings = TryCast(Settings.AllSettings(SettingEnum.Contact_AllowEditSynchronized).Value, DropDownValueNew)
                 If stvAllSettings IsNot Nothing Then
                     Dim selectedDropDownItemNew As SettingDropDownItemNew = stvAllSettings(TypeSetting.UserSetting)
                     If selectedDropDownItemNew = SettingDropDownItemNew.Yes Then
@@ -467,7 +467,7 @@ Namespace Model.Setting
             If Not _GetSetting_GenerateAlertsForEventCreatorAllowed.HasValue Then
                 ' A missing setting or one of another type falls through to the False default
                 ' below.
-                Dim stvAllSettings = TryCast(Settings.AllSettings(SettingEnum.GenerateAlertsForEventCreatorAllowed).Value, DropDownValueNew)
+                Dim stvAllSettings = TryCast(Settings.AllSettings(SettingEnum.AlertSystem_GenerateAlertsForEventCreator).Value, DropDownValueNew)
                 If stvAllSettings IsNot Nothing Then
                     Dim selectedDropDownItemNew As SettingDropDownItemNew = stvAllSettings(TypeSetting.UserSetting)
                     If selectedDropDownItemNew = SettingDropDownItemNew.Yes Then

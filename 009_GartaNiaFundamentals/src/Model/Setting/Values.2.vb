@@ -33,7 +33,7 @@ Partial Public Class Values
             Select Case setting
                 ' The web service timeouts are whole seconds; the provider reads them on every call,
                 ' so they must load with the other values (untyped, each read went back to the server).
-                Case SettingEnum.Identifier, SettingEnum.WebServiceTimeout, SettingEnum.DecupleWebServiceTimeoutSeconds
+                Case SettingEnum.Identifier, SettingEnum.Timeout_WebService, SettingEnum.Timeout_DecupleWebService
                     Return SettingValueType.IntegerValue
                 Case SettingEnum.DNWE_ApplicationTitle, SettingEnum.DNWE_Additional_ApplicationTitle, SettingEnum.DNWE_Disable_Printing_Watermark,
             SettingEnum.DNWE_Disable_Mailing_Watermark, SettingEnum.Disabled_DocumentMoving_Watermark_Watermark_String, SettingEnum.Setting45_LicenseKey
@@ -652,9 +652,9 @@ Partial Public Class Values
                 ' The drop-down settings the Outlook e-mail import and its wizard read; each reader takes the
                 ' value as a DropDownValueNew.
                 Case SettingEnum.OutlookExtensionMainMessage, SettingEnum.OutlookEmailAddress, SettingEnum.UniqueDocumentTitles,
-                     SettingEnum.CheckPDFPassword, SettingEnum.AutoCopySelectedPartsForEmailMessages, SettingEnum.EnableDocumentTagging,
+                     SettingEnum.PDF_Password_Check_At_Import, SettingEnum.AutoCopySelectedPartsForEmailMessages, SettingEnum.EnableDocumentTagging,
                      SettingEnum.CreatedLocalTime, SettingEnum.LastEditedLocalTime, SettingEnum.PublishedLocalTime,
-                     SettingEnum.ForceEMailAttachmentsToBeArchivedSeparately, SettingEnum.EnableDocumentDirections,
+                     SettingEnum.Archiving_ForceEMailAttachmentsToBeArchivedSeparately, SettingEnum.EnableDocumentDirections,
                      SettingEnum.UpdateDocuments_NewVersionProcessingMode_OL, SettingEnum.OfficeIntegration_OutlookArchiveSelectItemsByCTRL,
                      SettingEnum.Outlook_AllowShortcutsWhenMultipleImport, SettingEnum.UseSelectedFileAsLocationForArchiving,
                      SettingEnum.OfficeIntegration_OutlookArchiveSelectLastUsedFolder, SettingEnum.MaintainNamedPermissions

@@ -40,17 +40,17 @@ Namespace Model.Setting
                         ' The caption is the member name as written in the enum, so renaming any
                         ' member in this group changes what users see.
                         Return setting.ToString()
-                    Case SettingEnum.SMTP_UserName
+                    Case SettingEnum.Notification_Smtp_UserName
                         Return "@Setting_Smtp_UserName"
-                    Case SettingEnum.SMTP_Password
+                    Case SettingEnum.Notification_Smtp_Password
                         ' This key is also used for the FTP password further down. Changing the
                         ' label text behind it changes both captions.
                         Return "@Setting_Smtp_Password"
-                    Case SettingEnum.SMTP_Server
+                    Case SettingEnum.Notification_Smtp_Server
                         Return "@Setting_Smtp_Server"
-                    Case SettingEnum.SMTP_MailFrom
+                    Case SettingEnum.Notification_Smtp_MailFrom
                         Return "@Setting_Smtp_MailFrom"
-                    Case SettingEnum.SMTP_NameFrom
+                    Case SettingEnum.Notification_Smtp_NameFrom
                         Return "@Setting_Smtp_NameFrom"
                     Case SettingEnum.CheckVersion_Database
                         Return "@Setting_CheckVersion_Database"
@@ -132,7 +132,7 @@ Namespace Model.Setting
                         Return "@MailList_NumberSeries"
                     Case SettingEnum.Templates_SearchbehaviorIfElse
                         Return "@Settings_SearchBehaviorInIfElseActivity"
-                    Case SettingEnum.Setting_SynchronizeContactAllowEdit
+                    Case SettingEnum.Contact_AllowEditSynchronized
                         Return "@Settings_EditSynchronizedContacts"
                     Case SettingEnum.Company_PositionFirstRole
                         Return "@Settings_DirectionCompaniesLinks"
@@ -140,7 +140,7 @@ Namespace Model.Setting
                         Return "@Settings_DocumentImportCreationDateFromOutlook"
                     Case SettingEnum.CreatedDateAndTimeForImportedDocuments
                         Return "@Settings_CreatedDateAndTimeForImportedDocuments"
-                    Case SettingEnum.ProjectTypePermissions
+                    Case SettingEnum.CheckProjectTypePermissions
                         Return "@Settings_CheckProjectTypePermissions"
                     Case SettingEnum.Rights_SearchFileFolders
                         Return "@SettingsSearch_SettingsSearchFileFolder"
@@ -154,7 +154,7 @@ Namespace Model.Setting
                         Return "Last edited icons in DB"
                     Case SettingEnum.Keep_selected_folder
                         Return "@General_RememberCurrentFolder"
-                    Case SettingEnum.OpenNotesExpanded
+                    Case SettingEnum.Notes_ShowExpanded
                         Return "@note_shownotesexpanded"
                     Case SettingEnum.Number_of_EmployeesCompany
                         Return "@Settings_ItemsAmount"
@@ -170,9 +170,9 @@ Namespace Model.Setting
                         Return "Disable merge for Excel documents that exceed ... Mbs"
                     Case SettingEnum.Opendnolink
                         Return "@Settings_OpenDNOLink"
-                    Case SettingEnum.EmptyDocumentClipboard
+                    Case SettingEnum.EmptyDocumentClipboardAtGartaNiaExit
                         Return "@Setting_EmptyDocumentClipboard"
-                    Case SettingEnum.EmptyDocumentClipboardEMAIL
+                    Case SettingEnum.EmptyDocumentClipboardOnEmailSendFromClipboard
                         Return "@Setting_EmptyDocumentClipboardEmail"
                     Case SettingEnum.DNWE_MakePDF
                         Return "@Settings_UsePDFForWordDocuments"
@@ -188,7 +188,7 @@ Namespace Model.Setting
                         ' Like the grouped Case at the top, this setting shows its member name,
                         ' and renaming the member changes the caption.
                         Return setting.ToString()
-                    Case SettingEnum.CheckPermissionsWhenSearching
+                    Case SettingEnum.Search_UsePermissionCheckWhileSearching
                         Return "Check permissions when searching"
                     Case SettingEnum.ADSetupLastSynchronizeTime
                         Return "Last synchronized AD"
@@ -198,7 +198,7 @@ Namespace Model.Setting
                         Return "@General_UseExtendedRead"
                     Case SettingEnum.Permissions_ChooseExtendedRead
                         Return "@Permissions_MandatoryChooseExtendedRead"
-                    Case SettingEnum.ShowParentFile_Explorer
+                    Case SettingEnum.Explorer_ShowParentFileControlInExplorer
                         Return "@General_ShowParentFileControlInExplorer"
                     Case SettingEnum.Template_PreviewPane
                         Return "@Template_PreviewPane"
@@ -212,7 +212,7 @@ Namespace Model.Setting
                         ' Shows the member name. A rename of this enum member becomes visible on
                         ' the settings screen.
                         Return setting.ToString()
-                    Case SettingEnum.GoogleMapsURL
+                    Case SettingEnum.GoogeMapsUrl
                         Return "@Settings_GoogleMapsURL"
                     Case SettingEnum.DNWE_Externalurl1
                         Return "@General_DNWEurl"
@@ -230,7 +230,7 @@ Namespace Model.Setting
                         Return "Log merge"
                     Case SettingEnum.Rolecreationcheckbox
                         Return "@Settings_CheckPermissionsForDocumentType"
-                    Case SettingEnum.WebserviceTimeout
+                    Case SettingEnum.Timeout_WebService
                         Return "Web service timeout"
                     Case SettingEnum.WebserviceTimeout2
                         Return "Web service decuple timeout"
@@ -242,7 +242,7 @@ Namespace Model.Setting
                         Return "@General_ExpireTime"
                     Case SettingEnum.DNWE_Login_AutoLogin
                         Return "@General_LogonOnRestart"
-                    Case SettingEnum.SendExceptionMessages
+                    Case SettingEnum.SendExceptions
                         Return "Send exceptions"
                     Case SettingEnum.DNWE_ADTree
                         Return "@Settings_DepartmentView"
@@ -290,27 +290,27 @@ Namespace Model.Setting
                         Return "@General_NotificationSendTime"
                     Case SettingEnum.CustomMenuGartaNia
                         Return "Custom document context menu"
-                    Case SettingEnum.SendRemindersForOverdueTasks
+                    Case SettingEnum.Notification_SendRemindersForOverdueTasks
                         Return "@General_SendRemindersForOverdueTasks"
-                    Case SettingEnum.NotifyUserNewFeatures
+                    Case SettingEnum.NotifyAboutNewFeatures
                         Return "@General_NotifyAboutNewFeatures"
-                    Case SettingEnum.RotateWhileUploading
+                    Case SettingEnum.AutorotateImagesWhileUploading
                         Return "@General_RotateWhileUploading"
-                    Case SettingEnum.DNWE_FontStyleNameBody
+                    Case SettingEnum.Web_FontStyleName_Body
                         Return "@DNWE_FontStyleNameBody"
-                    Case SettingEnum.DNWE_FontStyleNameH1
+                    Case SettingEnum.Web_FontStyleName_H1
                         Return "@DNWE_FontStyleNameH1"
-                    Case SettingEnum.DNWE_FontStyleNameH2
+                    Case SettingEnum.Web_FontStyleName_H2
                         Return "@DNWE_FontStyleNameH2"
-                    Case SettingEnum.DNWE_FontStyleNameH3
+                    Case SettingEnum.Web_FontStyleName_H3
                         Return "@DNWE_FontStyleNameH3"
-                    Case SettingEnum.DNWE_FontStyleNameh4
+                    Case SettingEnum.Web_FontStyleName_H4
                         Return "@DNWE_FontStyleNameH4"
-                    Case SettingEnum.DNWE_FontStyleNameh5
+                    Case SettingEnum.Web_FontStyleName_H5
                         Return "@DNWE_FontStyleNameH5"
-                    Case SettingEnum.DNWE_FontStyleNameH6
+                    Case SettingEnum.Web_FontStyleName_H6
                         Return "@DNWE_FontStyleNameH6"
-                    Case SettingEnum.DNWE_DefaultMasterPage
+                    Case SettingEnum.Web_DefaultMasterPage
                         Return "@DNWE_DefaultMasterPage"
                     Case SettingEnum.DNWE_DefaultPageTemplate
                         Return "@DNWE_DefaultZoneTemplate"
@@ -326,7 +326,7 @@ Namespace Model.Setting
                         Return "@General_Indent"
                     Case SettingEnum.DNWE_DefaultSubFolders
                         Return "@General_ContactNamePattern"
-                    Case SettingEnum.DefaultDocTypeForRegistrations
+                    Case SettingEnum.DocumentRegistration_DefaultDocumentType
                         Return "@General_DefaultDocTypeForRegistrations"
                     Case SettingEnum.DNWE_DefaultStylesheet
                         Return "@DNWE_DefaultStylesheet"
@@ -334,43 +334,43 @@ Namespace Model.Setting
                         Return "@Settings_ACSettings"
                     Case SettingEnum.EasywriterButtonLabel
                         Return "@WelcomeLetterButton"
-                    Case SettingEnum.EnableSuggestedContacts
+                    Case SettingEnum.EnableSuggestedContactsSave
                         Return "Enable suggested contacts save"
-                    Case SettingEnum.RunSuggestedContactsSaveInSingleThread
+                    Case SettingEnum.RunSuggestedContactsSaveInMainThread
                         Return "Run suggested contacts save in main thread"
-                    Case SettingEnum.ImplicitDocShortcutPermissions
+                    Case SettingEnum.Implicit_Document_Shortcut_Permissions
                         Return "@Settings_ImplicitDocShortcutPermissions"
                     Case SettingEnum.EnableFeaturesPlugin
                         Return "@Settings_EnableOutlookFeatures"
                     Case SettingEnum.DoNotExcludeCountryNameFromAddresses
                         Return "@Settings_ExcludeCountryFromAddresses"
-                    Case SettingEnum.CprValidation
+                    Case SettingEnum.CPR_validation
                         Return "@General_CPRValidation"
                     Case SettingEnum.EnableInvoicesLoginCheck
                         Return "@Invoices_URLLoginEnabled"
                     Case SettingEnum.InvoicesLoginCheckTimeout
                         Return "@Invoices_SingleSignOnURL"
-                    Case SettingEnum.AllowWebMetaForms
+                    Case SettingEnum.Metaform_AllowWebForms
                         Return "Allow web metaforms"
                     Case SettingEnum.ForceMD5Check
                         Return "Force MD5 check"
-                    Case SettingEnum.CollapseMatchingFilesFolder
+                    Case SettingEnum.Email_CollapseMatchingFilesFolderDefault
                         Return "@Setting_CollapseMatchingFilesFolder"
-                    Case SettingEnum.CustomMenuFile
+                    Case SettingEnum.CustomContextMenu_File
                         Return "Custom file context menu"
                     Case SettingEnum.AttachmentBehaviour
                         Return "@Setting_AttachmentBehaviour"
-                    Case SettingEnum.Setting_MobileDocumentSorting
+                    Case SettingEnum.MobileDocumentSorting
                         Return "@Setting_MobileDocumentSorting"
-                    Case SettingEnum.RelatedRoleForResponsible
+                    Case SettingEnum.Related_role_for_responsible
                         Return "@Setting_RelatedRoleForResponsible"
-                    Case SettingEnum.CopyDocumentContactsToParent
+                    Case SettingEnum.CopyDocumentContactsPartsToParent
                         Return "@General_CopyDocumentContactsToParent"
                     Case SettingEnum.DefaultDocTypeDailyReports
                         Return "@Setting_DefaultDocTypeForDailyMail"
-                    Case SettingEnum.CopyDocumentUsersToParent
+                    Case SettingEnum.CopyDocumentUsersPartsToParent
                         Return "@General_CopyDocumentUsersToParent"
-                    Case SettingEnum.CopyDocumentGroupsToParent
+                    Case SettingEnum.CopyDocumentGroupsPartsToParent
                         Return "@General_CopyDocumentGroupsToParent"
                     Case SettingEnum.ManualRetrievalServiceURL
                         Return "@SKI_CFRServiceURL"
@@ -414,11 +414,11 @@ Namespace Model.Setting
                         Return "@DigitalMail_AttachmentTitlePattern"
                     Case SettingEnum.UniqueNumberPerProject
                         Return "@Settings_DocUniquePerFolder"
-                    Case SettingEnum.InternalAgendaTemplate
+                    Case SettingEnum.Agenda_Template_InternalTemplateAgenda
                         Return "@Agenda_InternalTemplateAgenda"
-                    Case SettingEnum.InternalAgendaItemTemplate
+                    Case SettingEnum.Agenda_Template_InternalTemplateAgendaItem
                         Return "@Agenda_InternalTemplateAgendaItem"
-                    Case SettingEnum.InternalDecisionTemplate
+                    Case SettingEnum.Agenda_Template_InternalTemplateDecision
                         Return "@Agenda_InternalTemplateDecision"
                     Case SettingEnum.InternalOutBoxTemplate
                         Return "@Agenda_InternalTemplateOutbox"
@@ -432,11 +432,11 @@ Namespace Model.Setting
                         Return "@Agenda_InternalDateFormat"
                     Case SettingEnum.InternalHoursFormat
                         Return "@Agenda_InternalHoursFormat"
-                    Case SettingEnum.InternalAgendaLabel
+                    Case SettingEnum.Agenda_Template_InternalAgendaLabel
                         Return "@Agenda_InternalAgendaLabel"
                     Case SettingEnum.InternalMinutesLabel
                         Return "@Agenda_InternalMinutesLabel"
-                    Case SettingEnum.InternalAgendaSupplementLabel
+                    Case SettingEnum.Agenda_Template_InternalAgendaSupplementLabel
                         Return "@Agenda_InternalAgendaSupplementLabel"
                     Case SettingEnum.InternalDecisionLabel
                         Return "@Agenda_InternalDecisionLabel"
@@ -444,13 +444,13 @@ Namespace Model.Setting
                         Return "@Agenda_InternalOpenLabel"
                     Case SettingEnum.InternalClosedLabel
                         Return "@Agenda_InternalClosedLabel"
-                    Case SettingEnum.InternalDoubleClosedLabel
+                    Case SettingEnum.Agenda_Template_InternalDoubleClosedLabel
                         Return "@Agenda_InternalDoubleClosedLabel"
-                    Case SettingEnum.ExternalAgendaTemplate
+                    Case SettingEnum.Agenda_Template_ExternalTemplateAgenda
                         Return "@Agenda_ExternalTemplateAgenda"
-                    Case SettingEnum.ExternalAgendaItemTemplate
+                    Case SettingEnum.Agenda_Template_ExternalTemplateAgendaItem
                         Return "@Agenda_ExternalTemplateAgendaItem"
-                    Case SettingEnum.ExternalDecisionTemplate
+                    Case SettingEnum.Agenda_Template_ExternalTemplateDecision
                         Return "@Agenda_ExternalTemplateDecision"
                     Case SettingEnum.ExternalOutBoxTemplate
                         Return "@Agenda_ExternalTemplateOutbox"
@@ -462,11 +462,11 @@ Namespace Model.Setting
                         Return "@Agenda_ExternalDateFormat"
                     Case SettingEnum.ExternalHoursFormat
                         Return "@Agenda_ExternalHoursFormat"
-                    Case SettingEnum.ExternalAgendaLabel
+                    Case SettingEnum.Agenda_Template_ExternalAgendaLabel
                         Return "@Agenda_ExternalAgendaLabel"
                     Case SettingEnum.ExternalMinutesLabel
                         Return "@Agenda_ExternalMinutesLabel"
-                    Case SettingEnum.ExternalAgendaSupplementLabel
+                    Case SettingEnum.Agenda_Template_ExternalAgendaSupplementLabel
                         Return "@Agenda_ExternalAgendaSupplementLabel"
                     Case SettingEnum.ExternalDecisionLabel
                         Return "@Agenda_ExternalDecisionLabel"
@@ -474,7 +474,7 @@ Namespace Model.Setting
                         Return "@Agenda_ExternalOpenLabel"
                     Case SettingEnum.ExternalClosedLabel
                         Return "@Agenda_ExternalClosedLabel"
-                    Case SettingEnum.ExternalDoubleClosedLabel
+                    Case SettingEnum.Agenda_Template_ExternalDoubleClosedLabel
                         Return "@Agenda_ExternalDoubleClosedLabel"
                     Case SettingEnum.Subscription_EnableOnCompleteDebates
                         Return "@Settings_EnableSubscriptionOnCompleteDebates"
@@ -484,7 +484,7 @@ Namespace Model.Setting
                         Return "@Settings_AskUserSubscribeWhenContributes"
                     Case SettingEnum.Subscription_NottifyOnlyOnceSameSubscription
                         Return "@Settings_NotifyOnlyOnceSameSubscription"
-                    Case SettingEnum.DNWE_EnableNotificationsOnPublishedDocuments
+                    Case SettingEnum.DNWE_NotificationService_EnableNotificationsOnPublishedDocuments
                         Return "@DNWE_EnableNotificationsOnPublishedDocuments"
                     Case SettingEnum.NotificationTemplateForCreatingDocuments
                         Return "@DNWE_TemplateForCreatingDocNotifications"
@@ -602,11 +602,11 @@ Namespace Model.Setting
                         Return "@DNWE_PrefillDomain"
                     Case SettingEnum.PortToFTP
                         Return "@General_Port"
-                    Case SettingEnum.HighlightNewVersionofDocument
+                    Case SettingEnum.Explorers_HighlightNewVersionOfDocument
                         Return "@Setting_HighlightNewVersionOfDocument"
                     Case SettingEnum.DNWE_HideUnusedRibbonButtons
                         Return "@DNWE_HideUnusedRibbonButtons"
-                    Case SettingEnum.PermissionTargetSelection
+                    Case SettingEnum.Permission_Target_Selection
                         Return "@Setting_PermissionTargetSelection"
                     Case SettingEnum.ConvertAttachmentsInAgendaItemToPDF
                         Return "@Agenda_ConvertAttachmentsToPDF"
@@ -620,11 +620,11 @@ Namespace Model.Setting
                         Return "@Setting_UseSearchLimitationsInAB"
                     Case SettingEnum.IncludeDocumentMarkup
                         Return "@Settings_IncludeDocumentMarkup"
-                    Case SettingEnum.EnableContractManagement
+                    Case SettingEnum.ContractManagement
                         Return "@Settings_ContractManagement"
-                    Case SettingEnum.MakeAlertsForAllParticipants
+                    Case SettingEnum.Agenda_MakeAlertsForParticipants
                         Return "@Alerts_MakeAlertsForParticipants"
-                    Case SettingEnum.ShowDesktopAlerts
+                    Case SettingEnum.AlertSystem_ShowDesktopAlerts
                         Return "@Alert_DesktopAlerts"
                     Case SettingEnum.EnableDesktopAlerts
                         Return "@Alert_ShowDesktopAlerts"
@@ -638,11 +638,11 @@ Namespace Model.Setting
                         Return "@Settings_ExpandPLTreeDefault"
                     Case SettingEnum.UserDefaultInputTemplate
                         Return "@Agenda_UseDefaultInputTemplate"
-                    Case SettingEnum.JournalizeAlert
+                    Case SettingEnum.Agenda_JournalizeAlerts
                         Return "@Alert_AlertIfDecisionJournalized"
                     Case SettingEnum.EnableDesktopAlertWhenJournalized
                         Return "@Alert_DesktopAlertWhenDecisionJournalized"
-                    Case SettingEnum.ExternalPublishingPath
+                    Case SettingEnum.Agenda_ExternalPublishingPath
                         Return "@Settings_ExternalPublishingPath"
                     Case SettingEnum.DNWE_HTMLFilename
                         Return "@Settings_ExternalHTMLTemplate"
@@ -672,7 +672,7 @@ Namespace Model.Setting
                         Return "@Settings_EnableCCRecipient"
                     Case SettingEnum.IdentifyAsCCRecipient
                         Return "@Settings_IdentifyCCRecipients"
-                    Case SettingEnum.GenerateAlertIfEventCreator
+                    Case SettingEnum.AlertSystem_GenerateAlertsForEventCreator
                         Return "Generate alerts for the event creator"
                     Case SettingEnum.SigningAPI
                         Return "@Sign_SigningAPI"
@@ -680,7 +680,7 @@ Namespace Model.Setting
                         Return "@Signing_ComfigurationApi"
                     Case SettingEnum.DaysBeforeEnvelopeExpire
                         Return "@DaysBeforeEnvelopeExpire"
-                    Case SettingEnum.DaysBeforeFirstReminderToSigner
+                    Case SettingEnum.ElectronicSigning_DaysBeforeFirstReminderSigner
                         Return "@DaysBeforeFirstReminderToSigner"
                     Case SettingEnum.ReminderFrequency
                         Return "@ReminderFrequency"
@@ -688,7 +688,7 @@ Namespace Model.Setting
                         Return "@EnvelopeAccessAfterCompletion"
                     Case SettingEnum.StoreSignedDocsAs
                         Return "@StoreSignedDocsAs"
-                    Case SettingEnum.LockDocumentsDuringSigning
+                    Case SettingEnum.ElectronicSigning_LockDocumentsDuringSigning
                         Return "@LockDocumentsDuringSigning"
                     Case SettingEnum.UnlockDocumentsOnRejectOrNotificationError
                         Return "@Sign_UnlockFailedDocuments"
@@ -718,9 +718,9 @@ Namespace Model.Setting
                         Return "@FoundCaseBySearch"
                     Case SettingEnum.ExtractAttachFromOutlook
                         Return "@ExtractAttachFromOutlook"
-                    Case SettingEnum.SendCaseShortcut
+                    Case SettingEnum.Case_SendShortcut_Action
                         Return "@SendCaseShortcut"
-                    Case SettingEnum.SendDocShortcut
+                    Case SettingEnum.Document_SendShortcut_Action
                         Return "@SendDocShortcut"
                     Case SettingEnum.DNWE_EmailSendTimeout
                         Return "Subscription notification sending timeout (in minutes)"
@@ -728,7 +728,7 @@ Namespace Model.Setting
                         Return "@CtrlMultipleSelection"
                     Case SettingEnum.FolderAutoselect
                         Return "@FolderAutoselect"
-                    Case SettingEnum.UseCheckInMetaform
+                    Case SettingEnum.Document_UseCheckInMetaform
                         Return "@UseCheckInMetaform"
                     Case SettingEnum.ConvertWithBookmarks
                         Return "@Settings_ConvertWithBookmarks"
@@ -795,7 +795,7 @@ Namespace Model.Setting
                     Case SettingEnum.SMS_Validation_for_Sign_Docs
                         ' This key is the same as the two-factor signing validation setting above.
                         Return "@Settings_TwoFactorSignDocsValidation"
-                    Case SettingEnum.GartaNiaTaskrunnerUser
+                    Case SettingEnum.GartaNiaTaskRunnerUserName
                         Return "@Settings_GartaNiaTaskrunnerUserName"
                     Case SettingEnum.DisableGoogleFontSelection
                         Return "@Settings_DisableGoogleFontSelection"
@@ -826,25 +826,25 @@ Namespace Model.Setting
                         Return "@Settings_MaxCountAttempts"
                     Case SettingEnum.MaxCountAtteptsIPAddress
                         Return "@Settings_MaxCountAtteptsIPAddress"
-                    Case SettingEnum.SearchServiceURL
+                    Case SettingEnum.Search_SearchServiceURL
                         Return "@Settings_SearchServiceURL"
-                    Case SettingEnum.DocContentPackageSize
+                    Case SettingEnum.Document_ContentPackageSize
                         Return "@Settings_DocContentPackageSize"
                     Case SettingEnum.GarretraLinkLifetime
                         Return "@Settings_GarretraLinkLifetime"
                     Case SettingEnum.logging_convertexcelattach
                         Return "@Settings_ConvertExcelAttach"
-                    Case SettingEnum.DnrwApiLogDocumentContentAccess
+                    Case SettingEnum.API_LogDocumentContentAccess
                         Return "@Settings_Log_API_LogDocumentContentAccess"
-                    Case SettingEnum.DnrwApiLogObjectPropertiesAccess
+                    Case SettingEnum.API_LogObjectPropertiesAccess
                         Return "@Settings_Log_API_LogObjectPropertiesAccess"
-                    Case SettingEnum.ESignaturesDefaultEmailMsg
+                    Case SettingEnum.ElectronicSignatures_DefaultEmailMessage
                         Return "@General_ESignaturesDefaultEmailMsg"
-                    Case SettingEnum.NemIDBankIDDefaulEmailMsg
+                    Case SettingEnum.NemIdBankIDSignatures_DefaultEmailMessage
                         Return "@General_NemIDBankIDDefaulEmailMsg"
                     Case SettingEnum.SigningAPIAllowDelegation
                         Return "@Signing_AllowDelegation"
-                    Case SettingEnum.ReportingServer
+                    Case SettingEnum.Reporting_Server_URL
                         Return "@Settings_ReportingServer"
                     Case SettingEnum.PersonNumberValidationExceptions
                         Return "Personal number validation exception"
@@ -862,11 +862,11 @@ Namespace Model.Setting
                         Return "@General_UseSSL"
                     Case SettingEnum.FormsAuthentication
                         Return "@FormLloginAuthentication"
-                    Case SettingEnum.FirstAgendaPath
+                    Case SettingEnum.Agenda_FirstAgenda_PublishingPath
                         Return "@Settings_FirstAgendaPath"
                     Case SettingEnum.AddDetailedEmailInfo
                         Return "@Settings_AddDetailedEmailInfo"
-                    Case SettingEnum.SaveSenderOrRecipientAsNewParty
+                    Case SettingEnum.Outlook_SaveSenderRecipientAsParty
                         Return "@General_SaveSenderOrRecipientAsParty"
                     Case SettingEnum.NumberOfDaysBeforeDiscard
                         Return "@General_NumberOfDaysBeforeDiscard"
@@ -874,15 +874,15 @@ Namespace Model.Setting
                         Return "@General_DeactivateAfterXdays"
                     Case SettingEnum.Setting_DeactivateWhenAfterEndDate
                         Return "@Geberal_DeactivateAfterExpired"
-                    Case SettingEnum.OneDriveClientID
+                    Case SettingEnum.OneDrive_ClientId
                         Return "OneDrive ClientId"
-                    Case SettingEnum.OneDriveClientSecret
+                    Case SettingEnum.OneDrive_ClientSecret
                         Return "OneDrive ClientSecret"
-                    Case SettingEnum.OneDriveTenantID
+                    Case SettingEnum.OneDrive_TenantId
                         Return "OneDrive TenantId"
                     Case SettingEnum.ExportDNO_IncludeWebPath
                         Return "@General_IncludeWebPathWhenSendingDNO"
-                    Case SettingEnum.ContactNamePatternInSearch
+                    Case SettingEnum.Contact_Name_Pattern_In_Picker_Search
                         Return "@General_ContactNamePatternInSearch"
                     Case SettingEnum.DeletedEnvelopesInformationDays
                         Return "@General_KeepEnvelopesDays"
@@ -895,7 +895,7 @@ Namespace Model.Setting
                         Return "@General_MailListView"
                     Case SettingEnum.HiddenSettingngDPProxyURL
                         Return "@General_HiddenSettingngDPProxyURL"
-                    Case SettingEnum.Workflow_AllowOldWorkflows
+                    Case SettingEnum.Allow_Old_Workflows
                         Return "Allow old workflows"
                     Case SettingEnum.FileSearch_FolderStructureExport
                         Return "Allow folder structure export"
@@ -911,9 +911,9 @@ Namespace Model.Setting
                         Return "ngDP Business receipt push API path"
                     Case SettingEnum.Setting_ngDP_BizDoc_URL_DownloadedAPI
                         Return "ngDP Business receipt downloaded API path"
-                    Case SettingEnum.CachingEnabled_ColumnView
+                    Case SettingEnum.EnableColumnViewCache
                         Return "Enable column view cache"
-                    Case SettingEnum.MsgConversionOnTheFly
+                    Case SettingEnum.EnableMSGConversionOnTheFly
                         Return "Enable MSG conversion on the fly"
                     Case SettingEnum.DNWE_AuthenticationMethod
                         Return "@Setting_AuthenticationMethod"
@@ -929,7 +929,7 @@ Namespace Model.Setting
                         Return "@Settings_ClientSecret"
                     Case SettingEnum.AzureCloudInstance
                         Return "Azure Cloud Instance"
-                    Case SettingEnum.PdfPasswordCheckAtImport
+                    Case SettingEnum.PDF_Password_Check_At_Import
                         Return "PDF Password check at import"
                     Case SettingEnum.CachingEnabled_Preview
                         Return "@Setting_CachePreview"
@@ -1010,7 +1010,7 @@ Namespace Model.Setting
                         Return "@DirEditing_OtherDocs"
                     Case SettingEnum.Outlook_SaveMainMsg
                         Return "Extension for import main message from Outlook"
-                    Case SettingEnum.AgendaExternalUrl
+                    Case SettingEnum.Agenda_External_HTTPS_URL
                         Return "@Settings_Agenda_External_HTTPS_URL"
                 End Select
             End If

@@ -133,7 +133,7 @@ Namespace Model.Setting
 
             ' Only the user layer is read. No is the default when nothing is cached.
             If (Not _GetSettingExtarct_Attahcments_When_DragDrop_From_Outlook.HasValue) Then
-                Dim allValue As DropDownValueNew = Settings.AllSettings(SettingEnum.Outlook_Extarct_Attahcments_When_DragDrop_From_Outlook).Value
+                Dim allValue As DropDownValueNew = Settings.AllSettings(SettingEnum.Extarct_Attahcments_When_DragDrop_From_Outlook).Value
                 _GetSettingExtarct_Attahcments_When_DragDrop_From_Outlook = allValue(TypeSetting.UserSetting)
             End If
 
@@ -204,7 +204,7 @@ Namespace Model.Setting
                 If (Not _GetSettingAlertSystem_ShowDesktopAlertsSleep.HasValue) Then
                     Dim intaerVal As IntegerValue = Nothing
                     Try
-                        intaerVal = Settings.AllSettings(SettingEnum.Settings_General_AlertSystem_ShowDesktopAlertsSleep).Value
+                        intaerVal = Settings.AllSettings(SettingEnum.AlertSystem_ShowDesktopAlertsSleep).Value
                     Catch ex As Exception
                         'Setting nezni - jedna se o globalni setting (Jedno pro celou aplikaci a nery napojeno na Firm a Uziv
                         'je to podobne jako GetSettingPasswordPolicyHistoryOrder_NumberPasswordsRemembered 
@@ -234,7 +234,7 @@ Namespace Model.Setting
                 If (Not _GetSettingAlertSystem_RelaodAlertsInfoSleep.HasValue) Then
                     Dim intaerVal As IntegerValue = Nothing
                     Try
-                        intaerVal = Settings.AllSettings(SettingEnum.Settings_General_AlertSystem_RelaodAlertsInfoSleep).Value
+                        intaerVal = Settings.AllSettings(SettingEnum.AlertSystem_RelaodAlertsInfoSleep).Value
                     Catch ex As Exception
                         'Setting nezni - jedna se o globalni setting (Jedno pro celou aplikaci a nery napojeno na Firm a Uziv
                         'je to podobne jako GetSettingPasswordPolicyHistoryOrder_NumberPasswordsRemembered 
@@ -289,7 +289,7 @@ Namespace Model.Setting
                 If (Not _SystemMonitoring_LastDateTimeCheck.HasValue) Then
                     Dim dateVal As DateValue = Nothing
                     Try
-                        dateVal = Settings.AllSettings(SettingEnum.Settings_SystemMonitoring_LastDateTimeCheck).Value
+                        dateVal = Settings.AllSettings(SettingEnum.SystemMonitoring_LastDateTimeCheck).Value
                     Catch ex As Exception
                     End Try
 
@@ -316,7 +316,7 @@ Namespace Model.Setting
                 If (Not _SystemMonitoring_LastDateTimeCheckOfFreeDiskSpaceOnDocumentStore.HasValue) Then
                     Dim dateVal As DateValue = Nothing
                     Try
-                        dateVal = Settings.AllSettings(SettingEnum.Settings_SystemMonitoring_LastDateTimeCheckOfFreeDiskSpaceOnDocumentStore).Value
+                        dateVal = Settings.AllSettings(SettingEnum.SystemMonitoring_LastDateTimeCheckOfFreeDiskSpaceOnDocumentStore).Value
                     Catch ex As Exception
                     End Try
 
@@ -382,7 +382,7 @@ Namespace Model.Setting
             ' Only the user layer is read. Notification_SMTP_SecirityMode_Auto is the default when
             ' nothing is cached.
             If (Not _GetSetting_Notification_Smtp_SecurityMode.HasValue) Then
-                Dim allValue As DropDownValueNew = Settings.AllSettings(SettingEnum.Notofications_Smtp_Security_Mode).Value
+                Dim allValue As DropDownValueNew = Settings.AllSettings(SettingEnum.Notification_Smtp_SecurityMode).Value
                 _GetSetting_Notification_Smtp_SecurityMode = allValue(TypeSetting.UserSetting)
             End If
 
@@ -399,7 +399,7 @@ Namespace Model.Setting
             ClearResultOfLazyLoading_CheckIsTimeToRun()
             ' Only the user layer is read. No is the default when nothing is cached.
             If (Not _GetAllow_Old_Workflows.HasValue) Then
-                Dim allValue As DropDownValueNew = Settings.AllSettings(SettingEnum.Workflow_Workflow1_Allow_Old_Workflows).Value
+                Dim allValue As DropDownValueNew = Settings.AllSettings(SettingEnum.Allow_Old_Workflows).Value
                 _GetAllow_Old_Workflows = allValue(TypeSetting.UserSetting)
             End If
 
@@ -418,7 +418,7 @@ Namespace Model.Setting
                 If (Not _GetSettingTConversation_PagingCountOfItemsByOneLoading.HasValue) Then
                     Dim intaerVal As IntegerValue = Nothing
                     Try
-                        intaerVal = Settings.AllSettings(SettingEnum.Settings_General_TConversation_PagingCountOfItemsByOneLoading).Value
+                        intaerVal = Settings.AllSettings(SettingEnum.Conversation_PagingCountOfItemsByOneLoading).Value
                     Catch ex As Exception
                         'Setting nezni - jedna se o globalni setting (Jedno pro celou aplikaci a nery napojeno na Firm a Uziv
                         'je to podobne jako GetSettingPasswordPolicyHistoryOrder_NumberPasswordsRemembered 
@@ -475,7 +475,7 @@ Namespace Model.Setting
             ClearResultOfLazyLoading_CheckIsTimeToRun()
             ' Only the user layer is read. No is the default when nothing is cached.
             If (Not _GetAdobe_API_DefaultCompression.HasValue) Then
-                Dim allValue As DropDownValueNew = Settings.AllSettings(SettingEnum.Adobe_API_Default_Compression).Value
+                Dim allValue As DropDownValueNew = Settings.AllSettings(SettingEnum.Adobe_API_DefaultCompression).Value
                 _GetAdobe_API_DefaultCompression = allValue(TypeSetting.UserSetting)
             End If
 

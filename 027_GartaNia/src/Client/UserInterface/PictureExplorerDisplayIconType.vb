@@ -8,7 +8,7 @@ Public Enum PictureExplorerDisplayIconType
     LargeIcons = 1
     Filmstrip = 2
     ' Further members that callers use, numbered after the last value in order of first use.
-    Medium = 3
-    Large = 4
+    Medium = MediumIcons
+    Large = LargeIcons
 End Enum
 End Namespace

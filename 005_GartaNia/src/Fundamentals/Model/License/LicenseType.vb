@@ -327,14 +327,12 @@ Namespace Fundamentals.Model.License
     GARTANIA_AUTOMATIC_FILE_CREATION = 74
     GartaNiaCvrLink = 75
     PublishAgendasExternal = 76
-    PublishAgendasFirst = 77
     MeetingPrepare = 78
     AgendaModule = 79
     DigitalPost = 80
     OptimizePDF = 81
     CloudEnabledGartaNia = 82
     SelfService = 83
-    ModuleExternalPublishing = 84
     FileEmbedder = 85
     ReportEmbedder = 86
     HasPdfModule = 87
@@ -342,7 +340,6 @@ Namespace Fundamentals.Model.License
     SecuritySyntheticYear = 89
     Digital_Post = 90
     Module_CommunicationPortal = 91
-    Module_ExternalPublish = 92
     Module_DocumentRouting = 93
     PdfToolsModule = 94
     XRead_ESIB_Addon = 95

@@ -14,9 +14,9 @@ Namespace Fundamentals.Model.License
     ResultCompare_FirstLess = -1
     ResultCompare_BothEqual = 0
     ' Further members that callers use, numbered after the last value in order of first use.
-    VersionUpdated = 1
+    VersionUpdated = Result_SuccessUpdated
     InstallationDateExpired = 2
-    NoUpdateNeeded = 3
+    NoUpdateNeeded = ResultCompare_BothEqual
   End Enum
 
 End Namespace

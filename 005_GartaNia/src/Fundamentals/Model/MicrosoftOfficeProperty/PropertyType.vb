@@ -7,7 +7,7 @@ Namespace Fundamentals.Model.MicrosoftOfficeProperty
 		Standard
 		Custom
 		' Further members that callers use, numbered after the last value in order of first use.
-		CustomProperty = 2
-		StandardProperty = 3
+		CustomProperty = Custom
+		StandardProperty = Standard
 	End Enum
 End Namespace

@@ -166,7 +166,7 @@ Namespace Model.Providers.Database
                 listOfCorrectedValues = New List(Of Model.Setting.Value)
             End If
             Select Case correctedValue.Setting
-                Case SettingEnum.SaveLogForDays,
+                Case SettingEnum.LogModule_SaveLogForDays,
                     SettingEnum.SelectedInitialPage,
                     SettingEnum.ActiveDirectoryConfig_LDAPPath_Prefix,
                     SettingEnum.AutomaticStartDataExport,
@@ -197,7 +197,7 @@ Namespace Model.Providers.Database
                 If _MandatorySettingsInTblSetting Is Nothing Then
                     _MandatorySettingsInTblSetting = New List(Of SettingEnum)
 
-                    _MandatorySettingsInTblSetting.Add(SettingEnum.SaveLogForDays)
+                    _MandatorySettingsInTblSetting.Add(SettingEnum.LogModule_SaveLogForDays)
 
                 End If
                 Return _MandatorySettingsInTblSetting
@@ -493,7 +493,7 @@ Namespace Model.Providers.Database
                     password = GartaNia.Fundamentals.Functions.Password.DecryptData(valueStr)
                     Return Value.CreateValueNew(DatabaseProvider, settingEn, password, valueUserString)
 
-                Case SettingEnum.SaveLogForDays
+                Case SettingEnum.LogModule_SaveLogForDays
                     Dim supportedValue As Integer
                     If Integer.TryParse(valueStr, supportedValue) Then
                         supportedValue = Model.Setting.Values.SaveLogForDays_RoundToMonthsYears(supportedValue)

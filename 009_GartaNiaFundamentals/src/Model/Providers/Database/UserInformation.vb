@@ -46,7 +46,7 @@ Namespace Model.Providers.Database
 
       Public Function GetGartaniaTaskrunnerUserNameFromSetting() As String
 
-         Dim userName = Setting_LoadById(Fundamentals.Model.Setting.SettingEnum.SYS_General_TaskRunner_UserName)
+         Dim userName = Setting_LoadById(Fundamentals.Model.Setting.SettingEnum.GartaNiaTaskRunnerUserName)
          ' A missing setting row (Nothing) and an empty value both fall back to the default
          ' account name.
          If String.IsNullOrEmpty(userName) Then

@@ -135,7 +135,7 @@ Namespace Model.Providers.WebService
                 'the only call in which setting is not loaded, should be user authentication
                 If GartaNia.Fundamentals.Model.Setting.Value.AllValueStringsNewAreLoaded = False Then Return 120
 
-                Return CType(GartaNia.Fundamentals.Model.Setting.Value.GetValueNew(Me, GartaNia.Fundamentals.Model.Setting.SettingEnum.WebServiceTimeout), GartaNia.Fundamentals.Model.Setting.IntegerValue)(GartaNia.Fundamentals.Model.Setting.TypeSetting.UserSetting)
+                Return CType(GartaNia.Fundamentals.Model.Setting.Value.GetValueNew(Me, GartaNia.Fundamentals.Model.Setting.SettingEnum.Timeout_WebService), GartaNia.Fundamentals.Model.Setting.IntegerValue)(GartaNia.Fundamentals.Model.Setting.TypeSetting.UserSetting)
             End Get
         End Property
 
@@ -151,7 +151,7 @@ Namespace Model.Providers.WebService
                     ' back to 600.
                     If GartaNia.Fundamentals.Model.Setting.Value.AllValueStringsNewAreLoaded = False Then Return 600
 
-                    Return CType(GartaNia.Fundamentals.Model.Setting.Value.GetValueNew(Me, GartaNia.Fundamentals.Model.Setting.SettingEnum.DecupleWebServiceTimeoutSeconds), GartaNia.Fundamentals.Model.Setting.IntegerValue)(GartaNia.Fundamentals.Model.Setting.TypeSetting.UserSetting)
+                    Return CType(GartaNia.Fundamentals.Model.Setting.Value.GetValueNew(Me, GartaNia.Fundamentals.Model.Setting.SettingEnum.Timeout_DecupleWebService), GartaNia.Fundamentals.Model.Setting.IntegerValue)(GartaNia.Fundamentals.Model.Setting.TypeSetting.UserSetting)
                 Catch ex As Exception
                 End Try
 
