@@ -505,7 +505,7 @@ Namespace Fundamentals.Enums.Designer
     StateArchiveLookup = 83
     Tags = 84
     MultilineTextBox = 85
-    BuildInField = 86
+    BuildInField = BuiltInField
     ContactList = 87
     Grid = 88
     Calculation = 89
@@ -523,7 +523,7 @@ Namespace Fundamentals.Enums.Designer
     PdfStrip = 101
     HtmlStrip = 102
     LinkButton = 103
-    RadioButtonList = 104
+    RadioButtonList = RadioButton
     Report = 105
     DateTimePicker = 106
     Line = 107
@@ -580,7 +580,7 @@ Namespace Fundamentals.Enums.Designer
     FilePicker = 158
     Enumerationvalue = 159
     GroupManager = 160
-    RadioButtons = 161
+    RadioButtons = RadioButton
     ContactPicker = 162
     Attachment = 163
     InfoField = 164
@@ -625,7 +625,7 @@ Namespace Fundamentals.Enums.Designer
     ComboAsString = 203
     CustomValueList = 204
     SystemValue = 205
-    DateAndTime = 206
+    DateAndTime = DateTime
     Record = 207
     WorkFlow = 208
     Rule = 209
