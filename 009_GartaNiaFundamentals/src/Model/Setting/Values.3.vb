@@ -187,11 +187,11 @@ Partial Public Class Values
                          SettingEnum.BookingCalendar_AllowedCustomViews_Meetings,
                          SettingEnum.GartaNia_DocumentListView_Notices,
                          SettingEnum.AddressBook_AllowedCustomViews_Document,
-                         SettingEnum.RelatedProjectsInABView,
+                         SettingEnum.Explorer_RelatedProjectsInABView,
                          SettingEnum.Document_ColumnViewForMailList
                             result = New GartaNiaObjectListValue(Of ExplorerView)(provider, setting, strDefaultValue, String.Empty)
 
-                        Case SettingEnum.Sites, SettingEnum.WebMasterPage
+                        Case SettingEnum.Sites, SettingEnum.Web_DefaultMasterPage
                             result = New GartaNiaObjectListValue(Of WebSite)(provider, setting, strDefaultValue, String.Empty)
 
                         Case SettingEnum.SiteTheme, SettingEnum.WebSiteTheme
@@ -203,7 +203,7 @@ Partial Public Class Values
                         Case SettingEnum.SiteThemeZoneTemplate, SettingEnum.WebContentTemplate
                             result = New GartaNiaObjectListValue(Of WebSiteZoneTemplate)(provider, setting, strDefaultValue, String.Empty)
 
-                        Case SettingEnum.StyleSheets, SettingEnum.WebStyleSheet
+                        Case SettingEnum.StyleSheets, SettingEnum.Web_DefaultStyleSheet
                             result = New GartaNiaObjectListValue(Of WebStyleSheet)(provider, setting, strDefaultValue, String.Empty)
 
                         Case SettingEnum.ConnectedSigningMessageShowCriteriaIsSet,
@@ -277,7 +277,7 @@ Partial Public Class Values
             ' DocumentContent falls back to, the declared defaults, and the last checks, which their
             ' readers count as never made while no date is stored.
             Select Case setting
-                Case SettingEnum.DocumentPackageSizeInBytes
+                Case SettingEnum.Document_ContentPackageSize
                     result = "5000000"
                 Case SettingEnum.View_TreeView_Indentation
                     result = DEFAULT_INDENT_IN_TREEVIEW.ToString()
@@ -285,10 +285,10 @@ Partial Public Class Values
                     result = DNWE_Document_GARRETRA_Link_Lifetime_DEFAULT.ToString()
                 Case SettingEnum.DefaultTemplateDesign
                     result = DEFAULT_DESIGN_ID_FOR_TEMPLATE.ToString()
-                Case SettingEnum.SaveLogForDays
+                Case SettingEnum.LogModule_SaveLogForDays
                     result = DEFAULT_COUNTDAYS_OF_SAVE_LOG_MODULE.ToString()
-                Case SettingEnum.Settings_SystemMonitoring_LastDateTimeCheck,
-                 SettingEnum.Settings_SystemMonitoring_LastDateTimeCheckOfFreeDiskSpaceOnDocumentStore,
+                Case SettingEnum.SystemMonitoring_LastDateTimeCheck,
+                 SettingEnum.SystemMonitoring_LastDateTimeCheckOfFreeDiskSpaceOnDocumentStore,
                  SettingEnum.SystemService_LastExecutionChecklogTime
                     result = String.Empty
             End Select
