@@ -27,7 +27,7 @@ Partial Public Class JobHandler
             Case "Feature_MarkFeatureShown"
                 _Data.AddRecord(New XElement("ShownFeature", New XAttribute("account", caller.UserName), New XAttribute("feature", P_(p, "feature"))))
                 Return String.Empty
-            Case "AlertGetAlerts", "AlertGetActiveDesktopAlertsCount"
+            Case "AlertGetAlerts", "Alert_GetActiveDesktopAlertsCount"
                 ' The number of the user's alerts that have fired and are not read yet (those shown
                 ' on the desktop only, for the desktop count).
                 Dim user As XElement = _Data.FindUser("account", caller.UserName)
@@ -43,7 +43,7 @@ Partial Public Class JobHandler
                 Return ListAnswer(used.Where(isDocument).Take(CInt(P_(p, "numberOfDocuments"))).Concat(used.Where(Function(r) Not isDocument(r)).Take(files)))
             Case "UserDefinedMenu_LoadGlobalMenu"
                 Return ObjectAnswer(_Data.Records("UserDefinedMenu").FirstOrDefault(Function(r) CStr(r.Attribute("isGlobal")) = "1"))
-            Case "Search_Criteria_LoadByType"
+            Case "SearchCriteria_LoadByType"
                 Return ListAnswer(_Data.Records("SearchCriteria").Where(Function(r) CStr(r.Attribute("type")) = P_(p, "searchCriteriaType")))
             Case "LoadAllByUserId"
                 Return DictionaryOfLists(_Data.Records("UserPreferences").Where(Function(r) CStr(r.Attribute("userId")) = P_(p, "userId")), "type", "UserPreferencesEnum")

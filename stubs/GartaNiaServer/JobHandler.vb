@@ -182,8 +182,8 @@ Partial Public Class JobHandler
 
             ' ---- the main window as it opens: users, pictures, post systems (JobHandler.Explorer.vb) ----
             Case "User_LoadAll", "LoadThumbLinkedPictureByRecordId", "Load_DigitalPostSenderSystems_10716001", "LoadAllByUserId",
-                 "CustomSendTo_Command_LoadAllByCurrentUserId", "Search_Criteria_LoadByType",
-                 "Feature_LoadShownFeatures", "Feature_MarkFeatureShown", "AlertGetAlerts", "AlertGetActiveDesktopAlertsCount",
+                 "CustomSendTo_Command_LoadAllByCurrentUserId", "SearchCriteria_LoadByType",
+                 "Feature_LoadShownFeatures", "Feature_MarkFeatureShown", "AlertGetAlerts", "Alert_GetActiveDesktopAlertsCount",
                  "LoadMostRecentlyUsedDocumentsAndFiles", "LoadMostRecentlyUsedDocuments", "UserDefinedMenu_LoadGlobalMenu"
                 Return RunExplorerJob(name, p, caller)
 
