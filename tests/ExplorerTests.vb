@@ -8,6 +8,8 @@ Imports System.Windows.Forms
 ' then the client's own entry point, its login form answered as a person would (demo/demo), against
 ' the application-server stand-in. It runs in a process of its own (this assembly's Main with
 ' "explorer"): the program's start, application object and exception hooks stay for the process.
+' Other tests run their own job there the same way (ExplorerTry.RunInOwnProcess(port, "Name") runs
+' the Run(explorer) of their module NameTry once the main window is open).
 Public Class ExplorerTests
 
     <Fact>
@@ -100,6 +102,11 @@ Public Module ExplorerTry
                          End Sub))
             Dim explorer = WaitForForm("GartaNiaExplorer")
             Threading.Thread.Sleep(5000)
+            If job <> "explorer" Then
+                ' Another test's job: the Run(explorer) of its module GartaNia.Tests.<job>Try.
+                GetType(ExplorerTry).Assembly.GetType("GartaNia.Tests." & job & "Try", True).GetMethod("Run").Invoke(Nothing, New Object() {explorer})
+                Exit Try
+            End If
             Dim tree = CType(explorer.GetType().GetProperty("OUTree", Flags).GetValue(explorer), DevComponents.AdvTree.AdvTree)
             Dim root = CType(explorer.Invoke(New Func(Of Object)(Function() tree.Nodes(0))), DevComponents.AdvTree.Node)
             Console.WriteLine("tree: " & root.Text)
@@ -117,7 +124,7 @@ Public Module ExplorerTry
     End Sub
 
     ''' <summary>Expands node in the tree, prints its children and returns the one named name.</summary>
-    Private Function ShowChildren(explorer As Form, node As DevComponents.AdvTree.Node, name As String) As DevComponents.AdvTree.Node
+    Public Function ShowChildren(explorer As Form, node As DevComponents.AdvTree.Node, name As String) As DevComponents.AdvTree.Node
         Dim children = CType(explorer.Invoke(New Func(Of List(Of DevComponents.AdvTree.Node))(Function()
                                                                                               node.Expand()
                                                                                               Return node.Nodes.Cast(Of DevComponents.AdvTree.Node)().ToList()
@@ -127,7 +134,7 @@ Public Module ExplorerTry
     End Function
 
     ''' <summary>The open form of that class once it is shown; after three minutes the open forms are printed and the process ends.</summary>
-    Private Function WaitForForm(typeName As String) As Form
+    Public Function WaitForForm(typeName As String) As Form
         Dim stopAt = DateTime.Now.AddMinutes(3)
         While DateTime.Now < stopAt
             Dim found = Application.OpenForms.Cast(Of Form)().ToList().FirstOrDefault(Function(f) f.GetType().Name = typeName AndAlso f.Visible)
@@ -137,7 +144,7 @@ Public Module ExplorerTry
         Throw New TimeoutException($"No {typeName}; open: {String.Join(" | ", Application.OpenForms.Cast(Of Form)().Select(Function(f) f.GetType().Name & " " & f.Text & ": " & Texts(f)))}")
     End Function
 
-    Private Function Texts(control As Control) As String
+    Public Function Texts(control As Control) As String
         Return String.Join(" / ", control.Controls.Cast(Of Control)().Select(Function(c) (c.Text & " " & Texts(c)).Trim()).Where(Function(t) t.Length > 0))
     End Function
 End Module
