@@ -20,8 +20,8 @@ Public Class ExplorerTests
             Dim output = ExplorerTry.RunInOwnProcess(port, "explorer")
             Assert.Contains("tree: Example Ltd", output)
             Assert.Contains("children of Example Ltd: Legal, Finance", output)
-            Assert.Contains("children of Finance: 2026-0002 Annual accounts", output)
-            Assert.Contains("documents of 2026-0002 Annual accounts: Balance sheet", output)
+            Assert.Contains("children of Contracts: 2026-0001 Office lease", output)
+            Assert.Contains("documents of 2026-0001 Office lease: Lease agreement, Floor plan", output)
         Finally
             If Not server.HasExited Then server.Kill()
         End Try
@@ -110,8 +110,8 @@ Public Module ExplorerTry
             Dim tree = CType(explorer.GetType().GetProperty("OUTree", Flags).GetValue(explorer), DevComponents.AdvTree.AdvTree)
             Dim root = CType(explorer.Invoke(New Func(Of Object)(Function() tree.Nodes(0))), DevComponents.AdvTree.Node)
             Console.WriteLine("tree: " & root.Text)
-            Dim finance = ShowChildren(explorer, root, "Finance")
-            Dim file = ShowChildren(explorer, finance, "2026-0002 Annual accounts")
+            Dim legal = ShowChildren(explorer, root, "Legal")
+            Dim file = ShowChildren(explorer, ShowChildren(explorer, legal, "Contracts"), "2026-0001 Office lease")
             explorer.Invoke(New MethodInvoker(Sub() tree.SelectedNode = file))
             Threading.Thread.Sleep(5000)
             Dim grid As Object = explorer.GetType().GetProperty("OUTreeExplorer", Flags).GetValue(explorer)

@@ -71,6 +71,15 @@ Namespace DevComponents.DotNetBar
     Public Class BaseItem
         Inherits Component
 
+        ''' <summary>The same item (the forms find their items with Select Case sender ... Case Me.SomeButton).</summary>
+        Public Shared Operator =(left As BaseItem, right As BaseItem) As Boolean
+            Return left Is right
+        End Operator
+
+        Public Shared Operator <>(left As BaseItem, right As BaseItem) As Boolean
+            Return left IsNot right
+        End Operator
+
         Private _text As String = ""
         Private _visible As Boolean = True
         Private _enabled As Boolean = True

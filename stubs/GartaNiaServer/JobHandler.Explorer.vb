@@ -4,7 +4,7 @@
 ' the user's preferences of every type and the user's own send-to commands and the
 ' saved search criteria of a type; the feature tips a user has seen;
 ' the count of the user's new alerts; the user's most recently used documents and files;
-' the global user-defined menu.
+' the global user-defined menu and those of a kind of node.
 ' Each answers from the data file; what the data holds none of is an empty list or no object.
 Partial Public Class JobHandler
 
@@ -43,6 +43,10 @@ Partial Public Class JobHandler
                 Return ListAnswer(used.Where(isDocument).Take(CInt(P_(p, "numberOfDocuments"))).Concat(used.Where(Function(r) Not isDocument(r)).Take(files)))
             Case "UserDefinedMenu_LoadGlobalMenu"
                 Return ObjectAnswer(_Data.Records("UserDefinedMenu").FirstOrDefault(Function(r) CStr(r.Attribute("isGlobal")) = "1"))
+            Case "UserDefinedMenu_LoadByTypeIdAndType"
+                ' The user-defined menu of a kind of node (and its type, e.g. a document type) in a style.
+                Return ObjectAnswer(_Data.Records("UserDefinedMenu").FirstOrDefault(Function(r) CStr(r.Attribute("typeId")) = P_(p, "typeId") AndAlso
+                    CStr(r.Attribute("nodeType")) = P_(p, "nodeType") AndAlso CStr(r.Attribute("menuStyle")) = P_(p, "menuStyle")))
             Case "SearchCriteria_LoadByType"
                 Return ListAnswer(_Data.Records("SearchCriteria").Where(Function(r) CStr(r.Attribute("type")) = P_(p, "searchCriteriaType")))
             Case "LoadAllByUserId"

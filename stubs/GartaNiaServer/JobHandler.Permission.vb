@@ -1,9 +1,13 @@
 ' Stands in for the permission jobs of the GartaNia application server that the client sends to learn
 ' what the user may do on a record (a file, a file folder ...): the functions of the roles the data's
 ' AllowableUserPermission records give that user on that record (tableId, recordId), read from the
-' roles' function lists (OrganizationalRole elements, the model's element form). A role given with
+' roles' function lists (OrganizationalRole elements, the model's element form); a document without
+' permissions of its own has those of its file. A role given with
 ' allowed="0" takes its functions away again. What the data does not hold is not granted.
 Partial Public Class JobHandler
+
+    Private Const TABLE_FILE As String = "5"
+    Private Const TABLE_DOCUMENT As String = "10"
 
     ''' <summary>
     ''' The permission job of RunJob's Select.
@@ -27,6 +31,11 @@ Partial Public Class JobHandler
     ''' </summary>
     Private Function UserFunctions(ByVal tableId As String, ByVal recordId As String, ByVal userId As String) As IEnumerable(Of Integer)
         Dim given = _Data.Records("AllowableUserPermission").Where(Function(r) CStr(r.Attribute("tableId")) = tableId AndAlso CStr(r.Attribute("recordId")) = recordId AndAlso CStr(r.Attribute("userId")) = userId).ToList()
+        If given.Count = 0 AndAlso tableId = TABLE_DOCUMENT Then
+            ' A document without permissions of its own has those of its file.
+            Dim document As XElement = _Data.Nodes.FirstOrDefault(Function(n) CStr(n.Attribute("id")) = recordId AndAlso CStr(n.Attribute("nodeType")) = NODETYPE_DOCUMENT.ToString())
+            If document IsNot Nothing Then Return UserFunctions(TABLE_FILE, CStr(document.Attribute("FileID")), userId)
+        End If
         Dim allowed = given.Where(Function(r) CStr(r.Attribute("allowed")) <> "0").SelectMany(Function(r) RoleFunctions(CStr(r.Attribute("roleId"))))
         Dim denied = given.Where(Function(r) CStr(r.Attribute("allowed")) = "0").SelectMany(Function(r) RoleFunctions(CStr(r.Attribute("roleId"))))
         Return allowed.Except(denied).Distinct().ToList()

@@ -184,7 +184,7 @@ Partial Public Class JobHandler
             Case "User_LoadAll", "LoadThumbLinkedPictureByRecordId", "Load_DigitalPostSenderSystems_10716001", "LoadAllByUserId",
                  "CustomSendTo_Command_LoadAllByCurrentUserId", "SearchCriteria_LoadByType",
                  "Feature_LoadShownFeatures", "Feature_MarkFeatureShown", "AlertGetAlerts", "Alert_GetActiveDesktopAlertsCount",
-                 "LoadMostRecentlyUsedDocumentsAndFiles", "LoadMostRecentlyUsedDocuments", "UserDefinedMenu_LoadGlobalMenu"
+                 "LoadMostRecentlyUsedDocumentsAndFiles", "LoadMostRecentlyUsedDocuments", "UserDefinedMenu_LoadGlobalMenu", "UserDefinedMenu_LoadByTypeIdAndType"
                 Return RunExplorerJob(name, p, caller)
 
             ' ---- the items of the explorer grid under a tree node (JobHandler.Items.vb) ----

@@ -47,15 +47,6 @@ Namespace Global.GartaNia.Client
         Public Property HelpPath As String = String.Empty
         Public Property ButtonDescription As String
         Public Property PseudoHotKeys As String = String.Empty
-
-        ''' <summary>The same button (the forms find their buttons with Select Case sender ... Case Me.SomeButton).</summary>
-        Public Shared Operator =(left As GartaNiaRibbonButton, right As GartaNiaRibbonButton) As Boolean
-            Return left Is right
-        End Operator
-
-        Public Shared Operator <>(left As GartaNiaRibbonButton, right As GartaNiaRibbonButton) As Boolean
-            Return left IsNot right
-        End Operator
     End Class
 End Namespace
 
