@@ -191,6 +191,10 @@ Partial Public Class JobHandler
             Case "GetOrganizationHierachyByParent"
                 Return RunItemsJob(name, p, caller)
 
+            ' ---- the search: quick search, search tab, query rules (JobHandler.Search.vb) ----
+            Case "GetOrganizationHierachySearch", "LoadDtSearchQueryValidationRuleAll", "Save_PreferencesPerUser", "NodeBase_GetTreePath"
+                Return RunSearchJob(name, p, caller)
+
             ' ---- what the user may do on a record (JobHandler.Permission.vb) ----
             Case "LoadPermission", "HasPermission"
                 Return RunPermissionJob(name, p, caller)

@@ -1,0 +1,283 @@
+' Stands in for the search of the GartaNia application server (its search engine over the database):
+' the client's quick search and its search tab send the whole search (Search.ToXmlString: what kinds
+' of items, the free text, the title, the node the search starts in and the filter items of the
+' search tab and its templates); each request is evaluated here against the data file's tree nodes
+' and their records (files by title, number and summary, documents by name and number, both by
+' their dates, types, creators and metadata values), and the hits go back in the form the client's
+' OrganizationHierachy.PerformSearch parses. Also the query validation rules of the search box.
+Imports System.Globalization
+
+Partial Public Class JobHandler
+
+    ' The kinds of item a search may ask for, by the nodeType of the data's tree nodes.
+    Private Const NODETYPE_FILE As String = "3"
+    Private Const NODETYPE_FILEFOLDER As String = "4"
+    Private Const NODETYPE_OUFOLDER As String = "2"
+    ' What the client splits the answer of GetOrganizationHierachySearch at: the hits, then the
+    ' "more results" flag.
+    Private Const RESULT_SEPARATOR As String = "@" & ChrW(0) & "@"
+    Private Const DEFAULT_RESULT_LIMIT As Integer = 100
+
+    ''' <summary>
+    ''' The search jobs of RunJob's Select.
+    ''' </summary>
+    Private Function RunSearchJob(ByVal name As String, ByVal p As Dictionary(Of String, String), ByVal caller As CallContext) As String
+        Select Case name
+            Case "LoadDtSearchQueryValidationRuleAll"
+                Return ListAnswer(_Data.Records("DtSearchQueryValidationRule"))
+            Case "GetOrganizationHierachySearch"
+                Dim search As XElement = FirstObject(P_(p, "search"))
+                Dim hits As List(Of XElement) = SearchNodes(search).ToList()
+                Dim limit As Integer = ResultLimit(search)
+                ' The first entry is no hit: its display name carries the server's times
+                ' ("sql ms,search engine ms"), which the client reads and drops.
+                Dim statistics As New XElement("OrganizationalUnit", New XAttribute("id", "0"), New XAttribute("type", "0"), New XAttribute("displayName", "0,0"),
+                    New XAttribute("parentId", "0"), New XAttribute("parentType", "0"), New XAttribute("created", NO_DATE), New XAttribute("createdById", "0"),
+                    New XAttribute("createdByName", ""), New XAttribute("deletedByName", ""), New XAttribute("lastEdited", NO_DATE), New XAttribute("lastEditedById", "0"),
+                    New XAttribute("lastEditedByName", ""), New XAttribute("sorting", "0"))
+                Return ListAnswer({statistics}.Concat(hits.Take(limit).Select(Function(n) HierarchyItem(n)))) & RESULT_SEPARATOR & (hits.Count > limit).ToString()
+            Case "NodeBase_GetTreePath"
+                ' The tree nodes from the top down to the node (parentId, parentType), which opening
+                ' a hit follows through the tree.
+                Dim path As New List(Of XElement)
+                Dim current As XElement = _Data.Nodes.FirstOrDefault(Function(n) CStr(n.Attribute("id")) = P_(p, "parentId") AndAlso CStr(n.Attribute("nodeType")) = P_(p, "parentType"))
+                While current IsNot Nothing AndAlso path.Count < 50
+                    path.Insert(0, WithHasChildren(current, False))
+                    Dim parentId As String = CStr(current.Attribute("parent"))
+                    Dim parentType As String = CStr(current.Attribute("parentNodeType"))
+                    current = _Data.Nodes.FirstOrDefault(Function(n) CStr(n.Attribute("id")) = parentId AndAlso CStr(n.Attribute("nodeType")) = parentType)
+                End While
+                Return ListAnswer(path)
+            Case "Save_PreferencesPerUser"
+                ' The user's preferences of a type (the quick search's choices, the last search ...),
+                ' kept as UserPreferences records: a new one gets the next id, a known id is replaced.
+                Dim preference As XElement = FirstObject(P_(p, "preference"))
+                preference.Name = "UserPreferences"
+                Dim id As Integer = CInt(If(CStr(preference.Attribute("id")), "0"))
+                Dim existing As XElement = If(id > 0, _Data.FindRecord("UserPreferences", "id", id.ToString()), Nothing)
+                If existing IsNot Nothing Then
+                    existing.ReplaceWith(preference)
+                    _Data.Save()
+                Else
+                    id = _Data.Records("UserPreferences").Select(Function(r) CInt(If(CStr(r.Attribute("id")), "0"))).DefaultIfEmpty(0).Max() + 1
+                    preference.SetAttributeValue("id", id)
+                    _Data.AddRecord(preference)
+                End If
+                Return id.ToString()
+        End Select
+        Return Nothing
+    End Function
+
+    ''' <summary>The number of hits the search asks for at most (its preference; all: the default limit).</summary>
+    Private Shared Function ResultLimit(ByVal search As XElement) As Integer
+        Dim preferences As XElement = PreferencesOf(search)
+        Dim number As Integer
+        If Integer.TryParse(CStr(preferences.Attribute("numberOfSearchResults")), number) AndAlso number > 0 Then Return number
+        Return DEFAULT_RESULT_LIMIT
+    End Function
+
+    ''' <summary>
+    ''' The user's search preferences the search carries: the SearchUserPreferences element holds
+    ''' them packed in its xml attribute (an empty element without any).
+    ''' </summary>
+    Private Shared Function PreferencesOf(ByVal search As XElement) As XElement
+        Dim holder As XElement = search.Descendants("SearchUserPreferences").FirstOrDefault()
+        If holder Is Nothing OrElse String.IsNullOrEmpty(CStr(holder.Attribute("xml"))) Then Return If(holder, New XElement("SearchUserPreferences"))
+        Return FirstObject(CStr(holder.Attribute("xml")))
+    End Function
+
+    ''' <summary>
+    ''' The tree nodes that meet every criterion of the search: of a kind it asks for, below its
+    ''' start node, holding each word of its free text and its title, and passing each enabled
+    ''' filter item.
+    ''' </summary>
+    Private Function SearchNodes(ByVal search As XElement) As IEnumerable(Of XElement)
+        Dim preferences As XElement = PreferencesOf(search)
+        Dim kinds As New List(Of String)
+        If Flag(search, "searchFiles") Then kinds.Add(NODETYPE_FILE)
+        If Flag(search, "searchDocuments") Then kinds.Add(NODETYPE_DOCUMENT.ToString())
+        If Flag(search, "searchFileFolders") Then kinds.Add(NODETYPE_FILEFOLDER)
+        If Flag(search, "searchOuFolders") Then kinds.Add(NODETYPE_OUFOLDER)
+        Dim freeText As String = If(CStr(search.Attribute("searchText")), String.Empty)
+        Dim title As String = If(CStr(preferences.Attribute("searchTitle")), String.Empty)
+        Dim description As String = If(CStr(preferences.Attribute("searchDescription")), String.Empty)
+        Dim startId As Integer = CInt(If(CStr(search.Attribute("startInNodeId")), "0"))
+        Dim startType As Integer = CInt(If(CStr(search.Attribute("startInNodeType")), "0"))
+        Dim filterElement As XElement = search.Element("SearchFilter")
+        Dim filters As List(Of XElement) = If(filterElement Is Nothing, New List(Of XElement), filterElement.Elements().Where(Function(f) CStr(f.Attribute("enabled")) <> "0" AndAlso CStr(f.Attribute("enabled")) <> "false").ToList())
+        Return _Data.Nodes.Where(Function(n) kinds.Contains(CStr(n.Attribute("nodeType"))) AndAlso
+                                     (startId <= 0 OrElse IsBelow(n, startId, startType)) AndAlso
+                                     Matches(FreeTextOf(n), freeText) AndAlso Matches(TitleOf(n), title) AndAlso Matches(DescriptionOf(n), description) AndAlso
+                                     filters.All(Function(f) Passes(n, f)))
+    End Function
+
+    Private Shared Function Flag(ByVal element As XElement, ByVal name As String) As Boolean
+        Dim value As String = CStr(element.Attribute(name))
+        Return value = "1" OrElse String.Equals(value, "true", StringComparison.OrdinalIgnoreCase)
+    End Function
+
+    ''' <summary>Whether node lies below the node id/type (itself included).</summary>
+    Private Function IsBelow(ByVal node As XElement, ByVal id As Integer, ByVal nodeType As Integer) As Boolean
+        Dim current As XElement = node
+        For depth As Integer = 0 To 50
+            If current Is Nothing Then Return False
+            If CInt(current.Attribute("id")) = id AndAlso CInt(current.Attribute("nodeType")) = nodeType Then Return True
+            Dim parentId As String = CStr(current.Attribute("parent"))
+            Dim parentType As String = CStr(current.Attribute("parentNodeType"))
+            If parentId = "0" Then Return False
+            current = _Data.Nodes.FirstOrDefault(Function(n) CStr(n.Attribute("id")) = parentId AndAlso CStr(n.Attribute("nodeType")) = parentType)
+        Next
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' Whether text holds each word of the query (case ignored). A word ending in * matches any
+    ''' word it begins; "quoted words" must stand together; an empty query matches all.
+    ''' </summary>
+    Private Shared Function Matches(ByVal content As String, ByVal query As String) As Boolean
+        If String.IsNullOrWhiteSpace(query) Then Return True
+        Dim haystack As String = " " & Text.RegularExpressions.Regex.Replace(content.ToLowerInvariant(), "[^\p{L}\p{N}\-]+", " ") & " "
+        For Each token As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(query.ToLowerInvariant(), """([^""]*)""|(\S+)")
+            Dim word As String = If(token.Groups(1).Success, token.Groups(1).Value, token.Groups(2).Value).Trim()
+            If word = "and" Then Continue For
+            If word.EndsWith("*") Then
+                If Not haystack.Contains(" " & word.TrimEnd("*"c)) Then Return False
+            ElseIf Not haystack.Contains(" " & Text.RegularExpressions.Regex.Replace(word, "[^\p{L}\p{N}\-]+", " ").Trim() & " ") Then
+                Return False
+            End If
+        Next
+        Return True
+    End Function
+
+#Region " What a node is searched by "
+
+    ''' <summary>The record of a file or document node (Nothing for other nodes or without one).</summary>
+    Private Function RecordOf(ByVal node As XElement) As XElement
+        Select Case CStr(node.Attribute("nodeType"))
+            Case NODETYPE_FILE
+                Return _Data.FindRecord("File", "id", CStr(node.Attribute("id")))
+            Case NODETYPE_DOCUMENT.ToString()
+                Return _Data.FindRecord("Document", "id", CStr(node.Attribute("id")))
+        End Select
+        Return Nothing
+    End Function
+
+    ''' <summary>The table id of the node's kind, as the metadata values name it (file 5, document 10).</summary>
+    Private Shared Function TableOf(ByVal node As XElement) As String
+        Return If(CStr(node.Attribute("nodeType")) = NODETYPE_FILE, "5", If(CStr(node.Attribute("nodeType")) = NODETYPE_DOCUMENT.ToString(), "10", "0"))
+    End Function
+
+    ''' <summary>A file's title (its node's name without one), a document's or folder's name.</summary>
+    Private Function TitleOf(ByVal node As XElement) As String
+        Return Value(RecordOf(node), "title", CStr(node.Attribute("name")))
+    End Function
+
+    Private Function NumberOf(ByVal node As XElement) As String
+        Return Value(RecordOf(node), "number", String.Empty)
+    End Function
+
+    Private Function DescriptionOf(ByVal node As XElement) As String
+        Dim record As XElement = RecordOf(node)
+        Return Value(record, "summary", Value(record, "description", String.Empty))
+    End Function
+
+    ''' <summary>The metadata values of the node's record (MetaDataValue records of its table and id).</summary>
+    Private Function MetaDataOf(ByVal node As XElement) As IEnumerable(Of XElement)
+        Dim table As String = TableOf(node)
+        Dim id As String = CStr(node.Attribute("id"))
+        Return _Data.Records("MetaDataValue").Where(Function(v) CStr(v.Attribute("tableId")) = table AndAlso CStr(v.Attribute("recordId")) = id)
+    End Function
+
+    ''' <summary>What the free text looks in: title or name, number, summary and the metadata values.</summary>
+    Private Function FreeTextOf(ByVal node As XElement) As String
+        Return String.Join(" ", {CStr(node.Attribute("name")), TitleOf(node), NumberOf(node), DescriptionOf(node)}.Concat(MetaDataOf(node).Select(Function(v) CStr(v.Attribute("value")))))
+    End Function
+
+    ''' <summary>
+    ''' The node's date of the kind (created, lastEdited): its record's, else (a document) that of
+    ''' its first or latest version; Nothing without one.
+    ''' </summary>
+    Private Function DateOf(ByVal node As XElement, ByVal kind As String) As Date?
+        Dim text As String = Value(RecordOf(node), kind, Nothing)
+        If text Is Nothing AndAlso CStr(node.Attribute("nodeType")) = NODETYPE_DOCUMENT.ToString() Then
+            Dim versions = _Data.Records("DocumentVersion").Where(Function(v) CStr(v.Attribute("documentId")) = CStr(node.Attribute("id"))).OrderBy(Function(v) CStr(v.Attribute("created"))).ToList()
+            If versions.Count > 0 Then text = CStr(If(kind = "created", versions.First(), versions.Last()).Attribute("created"))
+        End If
+        Dim result As Date
+        If text IsNot Nothing AndAlso Date.TryParse(text, CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal Or DateTimeStyles.AssumeUniversal, result) Then Return result
+        Return Nothing
+    End Function
+
+#End Region
+
+#Region " Filter items "
+
+    ''' <summary>
+    ''' Whether node passes the filter item (element named after its class). Items of other tables
+    ''' (address book) and kinds this stand-in does not evaluate pass every node.
+    ''' </summary>
+    Private Function Passes(ByVal node As XElement, ByVal filter As XElement) As Boolean
+        Select Case filter.Name.LocalName
+            Case "SearchFilterTextFreeText"
+                Return Matches(FreeTextOf(node), FilterText(filter))
+            Case "SearchFilterTextTitle"
+                Return Matches(TitleOf(node), FilterText(filter))
+            Case "SearchFilterTextDescription"
+                Return Matches(DescriptionOf(node), FilterText(filter))
+            Case "SearchFilterFileNumber", "SearchFilterDocumentNumber"
+                Dim number As String = FilterText(filter)
+                Return String.IsNullOrEmpty(number) OrElse NumberOf(node).IndexOf(number, StringComparison.OrdinalIgnoreCase) >= 0
+            Case "SearchFilterDateCreated"
+                Return InPeriod(DateOf(node, "created"), filter)
+            Case "SearchFilterDateModified"
+                Return InPeriod(DateOf(node, "lastEdited"), filter)
+            Case "SearchFilterFileType"
+                Return InIdList(If(CStr(node.Attribute("fileTypeId")), Value(RecordOf(node), "typeId", "")), filter)
+            Case "SearchFilterDocumentType"
+                Return InIdList(CStr(node.Attribute("documentTypeId")), filter)
+            Case "SearchFilterUserCreated"
+                Return InIdList(Value(RecordOf(node), "createdBy", ""), filter)
+            Case "SearchFilterMetaForms"
+                ' Each field with a value: the node's value of that field holds it.
+                Return filter.Elements().All(Function(field) String.IsNullOrEmpty(CStr(field.Attribute("value"))) OrElse
+                    MetaDataOf(node).Any(Function(v) CStr(v.Attribute("fieldId")) = CStr(field.Attribute("id")) AndAlso Matches(CStr(v.Attribute("value")), CStr(field.Attribute("value")))))
+        End Select
+        Return True
+    End Function
+
+    ''' <summary>The text a text or number filter item holds (its text or value attribute).</summary>
+    Private Shared Function FilterText(ByVal filter As XElement) As String
+        Return If(CStr(filter.Attribute("text")), If(CStr(filter.Attribute("value")), String.Empty))
+    End Function
+
+    ''' <summary>
+    ''' Whether the date lies in the filter's period (its customTimePeriod: fixed dates, each
+    ''' moved by its shift in days; an unset side is open). No date passes no period that is set.
+    ''' </summary>
+    Private Shared Function InPeriod(ByVal value As Date?, ByVal filter As XElement) As Boolean
+        Dim periodText As String = CStr(filter.Attribute("customTimePeriod"))
+        If String.IsNullOrEmpty(periodText) Then Return True
+        Dim period As XElement = FirstObject(periodText)
+        Dim from As Date? = PeriodSide(period, "fixedDateFrom", "shiftFrom")
+        Dim [to] As Date? = PeriodSide(period, "fixedDateTo", "shiftTo")
+        If Not from.HasValue AndAlso Not [to].HasValue Then Return True
+        If Not value.HasValue Then Return False
+        Return (Not from.HasValue OrElse value.Value >= from.Value) AndAlso (Not [to].HasValue OrElse value.Value < [to].Value.AddDays(1))
+    End Function
+
+    Private Shared Function PeriodSide(ByVal period As XElement, ByVal dateName As String, ByVal shiftName As String) As Date?
+        Dim result As Date
+        If Not Date.TryParse(CStr(period.Attribute(dateName)), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal Or DateTimeStyles.AssumeUniversal, result) Then Return Nothing
+        If result.Year < 1800 OrElse result.Year > 9000 Then Return Nothing
+        Return result.Date.AddDays(CInt(If(CStr(period.Attribute(shiftName)), "0")))
+    End Function
+
+    ''' <summary>Whether id is among the ids the filter lists (an empty list passes all).</summary>
+    Private Shared Function InIdList(ByVal id As String, ByVal filter As XElement) As Boolean
+        Dim ids As List(Of String) = filter.Descendants().Select(Function(e) If(CStr(e.Attribute("id")), CStr(e.Attribute("value")))).Where(Function(v) Not String.IsNullOrEmpty(v)).ToList()
+        Return ids.Count = 0 OrElse ids.Contains(id)
+    End Function
+
+#End Region
+
+End Class
