@@ -16,7 +16,7 @@ Partial Public Class JobHandler
     ' What the client splits the answer of GetOrganizationHierachySearch at: the hits, then the
     ' "more results" flag.
     Private Const RESULT_SEPARATOR As String = "@" & ChrW(0) & "@"
-    Private Const DEFAULT_RESULT_LIMIT As Integer = 100
+    Private Const DEFAULT_RESULT_LIMIT As Integer = 200
 
     ''' <summary>
     ''' The search jobs of RunJob's Select.
@@ -27,6 +27,7 @@ Partial Public Class JobHandler
                 Return ListAnswer(_Data.Records("DtSearchQueryValidationRule"))
             Case "GetOrganizationHierachySearch"
                 Dim search As XElement = FirstObject(P_(p, "search"))
+                Console.WriteLine("SEARCHXML " & search.ToString()) 'DEBUG
                 Dim hits As List(Of XElement) = SearchNodes(search).ToList()
                 Dim limit As Integer = ResultLimit(search)
                 ' The first entry is no hit: its display name carries the server's times
@@ -35,7 +36,18 @@ Partial Public Class JobHandler
                     New XAttribute("parentId", "0"), New XAttribute("parentType", "0"), New XAttribute("created", NO_DATE), New XAttribute("createdById", "0"),
                     New XAttribute("createdByName", ""), New XAttribute("deletedByName", ""), New XAttribute("lastEdited", NO_DATE), New XAttribute("lastEditedById", "0"),
                     New XAttribute("lastEditedByName", ""), New XAttribute("sorting", "0"))
+                Console.WriteLine("SEARCHHITS " & String.Join(", ", hits.Select(Function(h) CStr(h.Attribute("name"))))) 'DEBUG
                 Return ListAnswer({statistics}.Concat(hits.Take(limit).Select(Function(n) HierarchyItem(n)))) & RESULT_SEPARATOR & (hits.Count > limit).ToString()
+            Case "Search_PerformSearch"
+                ' The detailed result list of the search tab: a page of SearchResult elements, ahead
+                ' of them one that carries the totals (found, pages, more results) and the times.
+                Dim search As XElement = FirstObject(P_(p, "search"))
+                Dim hits As List(Of XElement) = SearchNodes(search).Take(ResultLimit(search)).ToList()
+                Dim perPage As Integer = Math.Max(1, CInt(If(CStr(search.Attribute("itemsPerPage")), "0")))
+                Dim page As Integer = Math.Max(1, CInt(If(CStr(search.Attribute("currentPage")), "1")))
+                Dim statistics As XElement = SearchResultElement(Nothing, hits.Count)
+                statistics.SetAttributeValue("pageCount", (hits.Count + perPage - 1) \ perPage)
+                Return ListAnswer({statistics}.Concat(hits.Skip((page - 1) * perPage).Take(perPage).Select(Function(n) SearchResultElement(n, hits.Count))))
             Case "NodeBase_GetTreePath"
                 ' The tree nodes from the top down to the node (parentId, parentType), which opening
                 ' a hit follows through the tree.
@@ -48,6 +60,16 @@ Partial Public Class JobHandler
                     current = _Data.Nodes.FirstOrDefault(Function(n) CStr(n.Attribute("id")) = parentId AndAlso CStr(n.Attribute("nodeType")) = parentType)
                 End While
                 Return ListAnswer(path)
+            Case "ExplorerView_LoadByNodeType"
+                ' The user's views of a kind (the result views of the search tab ...): ExplorerView
+                ' records of that type (t).
+                Return ListAnswer(_Data.Records("ExplorerView").Where(Function(v) CStr(v.Attribute("t")) = P_(p, "type")))
+            Case "LogUsageString"
+                ' A text the user searched for (free text, title ...), kept with its type and time.
+                Dim user As XElement = _Data.FindUser("account", caller.UserName)
+                _Data.AddRecord(New XElement("MostRecentlyUsedString", New XAttribute("userId", If(user Is Nothing, "0", CStr(user.Attribute("userId")))),
+                                             New XAttribute("type", P_(p, "type")), New XAttribute("recordString", P_(p, "recordString")), New XAttribute("used", DateTime.UtcNow.ToString("u"))))
+                Return String.Empty
             Case "Save_PreferencesPerUser"
                 ' The user's preferences of a type (the quick search's choices, the last search ...),
                 ' kept as UserPreferences records: a new one gets the next id, a known id is replaced.
@@ -70,9 +92,14 @@ Partial Public Class JobHandler
 
     ''' <summary>The number of hits the search asks for at most (its preference; all: the default limit).</summary>
     Private Shared Function ResultLimit(ByVal search As XElement) As Integer
-        Dim preferences As XElement = PreferencesOf(search)
-        Dim number As Integer
-        If Integer.TryParse(CStr(preferences.Attribute("numberOfSearchResults")), number) AndAlso number > 0 Then Return number
+        ' The preference holds the choice of the result number list (SearchResultNumber).
+        Select Case CStr(PreferencesOf(search).Attribute("numberOfSearchResults"))
+            Case "10083" : Return 200
+            Case "10084" : Return 500
+            Case "10085" : Return 1000
+            Case "10248" : Return 2000
+            Case "10249" : Return 3000
+        End Select
         Return DEFAULT_RESULT_LIMIT
     End Function
 
@@ -136,7 +163,8 @@ Partial Public Class JobHandler
     ''' </summary>
     Private Shared Function Matches(ByVal content As String, ByVal query As String) As Boolean
         If String.IsNullOrWhiteSpace(query) Then Return True
-        Dim haystack As String = " " & Text.RegularExpressions.Regex.Replace(content.ToLowerInvariant(), "[^\p{L}\p{N}\-]+", " ") & " "
+        ' The words of the text, those joined by hyphens (numbers such as 2026-0001) both whole and apart.
+        Dim haystack As String = " " & Text.RegularExpressions.Regex.Replace(content.ToLowerInvariant(), "[^\p{L}\p{N}\-]+", " ") & " " & Text.RegularExpressions.Regex.Replace(content.ToLowerInvariant(), "[^\p{L}\p{N}]+", " ") & " "
         For Each token As Text.RegularExpressions.Match In Text.RegularExpressions.Regex.Matches(query.ToLowerInvariant(), """([^""]*)""|(\S+)")
             Dim word As String = If(token.Groups(1).Success, token.Groups(1).Value, token.Groups(2).Value).Trim()
             If word = "and" Then Continue For
@@ -147,6 +175,47 @@ Partial Public Class JobHandler
             End If
         Next
         Return True
+    End Function
+
+    ''' <summary>
+    ''' A row of the detailed result list as SearchResult.FromXml reads it (type 5: a document with
+    ''' its "document" element, else a file with its "file" element); Nothing gives the row of totals.
+    ''' </summary>
+    Private Function SearchResultElement(ByVal node As XElement, ByVal total As Integer) As XElement
+        Dim isDocument As Boolean = node IsNot Nothing AndAlso CStr(node.Attribute("nodeType")) = NODETYPE_DOCUMENT.ToString()
+        Dim lastEdited As Date? = If(node Is Nothing, Nothing, DateOf(node, "lastEdited"))
+        Dim result As New XElement("SearchResult",
+            New XAttribute("displayName", If(node Is Nothing, "", CStr(node.Attribute("name")))), New XAttribute("lastEdited", If(lastEdited.HasValue, lastEdited.Value.ToString("u"), NO_DATE)),
+            New XAttribute("lastEditedById", Value(If(node Is Nothing, Nothing, RecordOf(node)), "lastEditedBy", "0")), New XAttribute("recordId", If(node Is Nothing, "0", CStr(node.Attribute("id")))),
+            New XAttribute("relevance", "100"), New XAttribute("summary", If(node Is Nothing, "", DescriptionOf(node))), New XAttribute("type", If(isDocument, "5", "0")),
+            New XAttribute("words", ""), New XAttribute("pageCount", "0"), New XAttribute("totalFound", total), New XAttribute("engineTime", "0"), New XAttribute("sqlTime", "0"),
+            New XAttribute("webServerTime", "0"), New XAttribute("uiTime", "0"), New XAttribute("moreResultsPresent", "0"))
+        If node Is Nothing Then Return result
+        If isDocument Then
+            result.Add(New XElement(DocumentModel(node)) With {.Name = "document"})
+        ElseIf RecordOf(node) IsNot Nothing Then
+            result.Add(New XElement(RecordOf(node)) With {.Name = "file"})
+        End If
+        Return result
+    End Function
+
+    ''' <summary>
+    ''' The document of a tree node in the element form Document.FromXml reads: its record where the
+    ''' data holds one, else made from the node and its versions.
+    ''' </summary>
+    Private Function DocumentModel(ByVal node As XElement) As XElement
+        Dim record As XElement = RecordOf(node)
+        If record IsNot Nothing Then Return record
+        Dim created As String = If(DateOf(node, "created")?.ToString("u"), NO_DATE)
+        Dim lastEdited As String = If(DateOf(node, "lastEdited")?.ToString("u"), NO_DATE)
+        Return New XElement("Document",
+            New XAttribute("id", CStr(node.Attribute("id"))), New XAttribute("parentId", CStr(node.Attribute("parent"))), New XAttribute("parentType", CStr(node.Attribute("parentNodeType"))),
+            New XAttribute("fileId", If(CStr(node.Attribute("FileID")), "0")), New XAttribute("title", CStr(node.Attribute("name"))), New XAttribute("name", CStr(node.Attribute("name"))),
+            New XAttribute("extension", If(CStr(node.Attribute("extension")), "")), New XAttribute("DocumentTypeId", If(CStr(node.Attribute("documentTypeId")), "0")),
+            New XAttribute("checkOutToId", If(CStr(node.Attribute("checkedoutto")), "0")), New XAttribute("fileSize", If(CStr(node.Attribute("fileSize")), "0")),
+            New XAttribute("created", created), New XAttribute("lastEdited", lastEdited), New XAttribute("lastUsed", lastEdited), New XAttribute("type", "0"), New XAttribute("number", ""),
+            New XAttribute("published", If(CStr(node.Attribute("published")) = "1", lastEdited, NO_DATE)), New XAttribute("offlineState", If(CStr(node.Attribute("offlineState")), "0")),
+            New XAttribute("deletedDate", NO_DATE), New XAttribute("properties_LastEdited", lastEdited))
     End Function
 
 #Region " What a node is searched by "

@@ -192,7 +192,8 @@ Partial Public Class JobHandler
                 Return RunItemsJob(name, p, caller)
 
             ' ---- the search: quick search, search tab, query rules (JobHandler.Search.vb) ----
-            Case "GetOrganizationHierachySearch", "LoadDtSearchQueryValidationRuleAll", "Save_PreferencesPerUser", "NodeBase_GetTreePath"
+            Case "GetOrganizationHierachySearch", "LoadDtSearchQueryValidationRuleAll", "Save_PreferencesPerUser", "NodeBase_GetTreePath",
+                 "LogUsageString", "ExplorerView_LoadByNodeType", "Search_PerformSearch"
                 Return RunSearchJob(name, p, caller)
 
             ' ---- what the user may do on a record (JobHandler.Permission.vb) ----
