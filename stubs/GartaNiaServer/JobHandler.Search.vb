@@ -62,8 +62,14 @@ Partial Public Class JobHandler
                 Return ListAnswer(path)
             Case "ExplorerView_LoadByNodeType"
                 ' The user's views of a kind (the result views of the search tab ...): ExplorerView
-                ' records of that type (t).
+                ' records of that type (t); one view by its id.
                 Return ListAnswer(_Data.Records("ExplorerView").Where(Function(v) CStr(v.Attribute("t")) = P_(p, "type")))
+            Case "ExplorerView_LoadById"
+                Return ObjectAnswer(_Data.FindRecord("ExplorerView", "id", P_(p, "explorerViewId")))
+            Case "Search_Criteria_LoadAllSharedForCurrentUser"
+                ' The saved searches other users share (shared="1").
+                Dim user As XElement = _Data.FindUser("account", caller.UserName)
+                Return ListAnswer(_Data.Records("SearchCriteria").Where(Function(c) CStr(c.Attribute("shared")) = "1" AndAlso (user Is Nothing OrElse CStr(c.Attribute("createdBy")) <> CStr(user.Attribute("userId")))))
             Case "LogUsageString"
                 ' A text the user searched for (free text, title ...), kept with its type and time.
                 Dim user As XElement = _Data.FindUser("account", caller.UserName)

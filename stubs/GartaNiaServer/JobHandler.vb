@@ -193,7 +193,8 @@ Partial Public Class JobHandler
 
             ' ---- the search: quick search, search tab, query rules (JobHandler.Search.vb) ----
             Case "GetOrganizationHierachySearch", "LoadDtSearchQueryValidationRuleAll", "Save_PreferencesPerUser", "NodeBase_GetTreePath",
-                 "LogUsageString", "ExplorerView_LoadByNodeType", "Search_PerformSearch"
+                 "LogUsageString", "ExplorerView_LoadByNodeType", "Search_PerformSearch", "Search_Criteria_LoadAllSharedForCurrentUser",
+                 "ExplorerView_LoadById"
                 Return RunSearchJob(name, p, caller)
 
             ' ---- what the user may do on a record (JobHandler.Permission.vb) ----

@@ -324,7 +324,9 @@ Namespace UserInterface.Search
             FilterFlowLayoutPanel.SuspendLayout()
             FilterFlowLayoutPanel.Controls.Clear()
             For Each item As Global.GartaNia.Fundamentals.Model.SearchFilter.SearchFilterItem In _Filters.Keys
-                Dim caption As String = String.Join(", ", item.ToUserFriendlyFilter.Select(Function(f) f.ToString()))
+                ' Each part of the filter as its caption and values ("Modified 11/1/2026 - 12/30/9998").
+                Dim caption As String = String.Join(", ", If(item.ToUserFriendlyFilter, New List(Of Global.GartaNia.Fundamentals.Model.FilterItem)).Select(
+                    Function(f) (f.FieldCaption & " " & f.FirstValue & If(String.IsNullOrEmpty(f.SecondValue), "", " - " & f.SecondValue)).Trim()))
                 Dim check As New System.Windows.Forms.CheckBox() With {.AutoSize = True, .Checked = item.Enabled, .Text = caption, .Tag = item}
                 AddHandler check.CheckedChanged, Sub(sender As Object, e As EventArgs) CType(CType(sender, System.Windows.Forms.CheckBox).Tag, Global.GartaNia.Fundamentals.Model.SearchFilter.SearchFilterItem).Enabled = CType(sender, System.Windows.Forms.CheckBox).Checked
                 FilterFlowLayoutPanel.Controls.Add(check)
@@ -793,6 +795,7 @@ Namespace UserInterface.Search
                 g.Columns.Add("CreatedByColumn", Global.GartaNia.Fundamentals.Label.GetLabel("@General_CreatedBy"))
                 g.Columns.Add("LastEditedColumn", Global.GartaNia.Fundamentals.Label.GetLabel("@General_LastEdited"))
                 AddHandler g.Enter, Sub(sender As Object, e As EventArgs) _CurrentGrid = CType(sender, System.Windows.Forms.DataGridView)
+                AddHandler g.CellDoubleClick, AddressOf Grid_CellDoubleClick
             Next
             Controls.Add(Grid)
             Controls.Add(SharedGrid)
@@ -840,6 +843,14 @@ Namespace UserInterface.Search
                 Dim index As Integer = grid.Rows.Add(criteria.Name, criteria.CreatedBy_DisplayName, criteria.LastEdited_LocalTime)
                 grid.Rows(index).Tag = criteria
             Next
+        End Sub
+
+        ''' <summary>A double-clicked saved search opens in the search tab's filter panel (the main window's EditSearchCriteria).</summary>
+        Private Sub Grid_CellDoubleClick(sender As Object, e As System.Windows.Forms.DataGridViewCellEventArgs)
+            Dim grid As System.Windows.Forms.DataGridView = CType(sender, System.Windows.Forms.DataGridView)
+            If e.RowIndex < 0 OrElse e.RowIndex >= grid.Rows.Count Then Return
+            Dim criteria As Global.GartaNia.Fundamentals.Model.SearchCriteria = TryCast(grid.Rows(e.RowIndex).Tag, Global.GartaNia.Fundamentals.Model.SearchCriteria)
+            If criteria IsNot Nothing Then My.MyApplication.ExplorerManager.EditSearchCriteria(criteria)
         End Sub
 
         ''' <summary>The searches selected in grid, in the order of the rows.</summary>
