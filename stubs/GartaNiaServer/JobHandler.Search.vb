@@ -48,6 +48,24 @@ Partial Public Class JobHandler
                 Dim statistics As XElement = SearchResultElement(Nothing, hits.Count)
                 statistics.SetAttributeValue("pageCount", (hits.Count + perPage - 1) \ perPage)
                 Return ListAnswer({statistics}.Concat(hits.Skip((page - 1) * perPage).Take(perPage).Select(Function(n) SearchResultElement(n, hits.Count))))
+            Case "LoadFilesByNumber"
+                ' The quick search by a file's number: "t" and the file, or "f" when no file has it.
+                Dim file As XElement = _Data.Records("File").FirstOrDefault(Function(f) String.Equals(CStr(f.Attribute("number")), P_(p, "number").Trim(), StringComparison.OrdinalIgnoreCase))
+                Return If(file Is Nothing, "f", "t" & ObjectAnswer(file))
+            Case "Contact_Search"
+                ' The address book's search: the companies and persons (Company and Person records)
+                ' of the kind (tableId: 7 persons, 8 companies, else both) and list asked for, whose
+                ' name holds the name searched for and whose details hold the free text.
+                Dim preferences As XElement = If(p.ContainsKey("searchPreferences"), Unpacked(FirstObject(p("searchPreferences"))), New XElement("AddressBookSearchUserPreferences"))
+                Dim listId As String = If(CStr(preferences.Attribute("contactListId")), "-1")
+                Dim found As List(Of XElement) = {"8", "7"}.Where(Function(t) P_(p, "tableId") = t OrElse (P_(p, "tableId") <> "7" AndAlso P_(p, "tableId") <> "8")).
+                    SelectMany(Function(t) _Data.Records(If(t = "8", "Company", "Person"))).
+                    Where(Function(c) (listId.StartsWith("-") OrElse listId = "0" OrElse CStr(c.Attribute("contactTypeId")) = listId) AndAlso
+                                      Matches(String.Join(" ", {"displayName", "firstName", "lastName"}.Select(Function(a) CStr(c.Attribute(a)))), CStr(preferences.Attribute("name"))) AndAlso
+                                      Matches(String.Join(" ", c.Attributes().Select(Function(a) a.Value)), P_(p, "searchFor") & " " & CStr(preferences.Attribute("freeText")))).ToList()
+                Return ObjectAnswer(New XElement("ContactSearchResult", New XAttribute("totalContactsInList", found.Count), New XAttribute("totalContactsInLetter", found.Count),
+                                                 New XAttribute("visibleContactsInList", found.Count), New XAttribute("visibleContactsInLetter", found.Count),
+                                                 New XElement("contacts", found.Select(Function(c) New XElement(c)))))
             Case "NodeBase_GetTreePath"
                 ' The tree nodes from the top down to the node (parentId, parentType), which opening
                 ' a hit follows through the tree.
@@ -114,8 +132,12 @@ Partial Public Class JobHandler
     ''' them packed in its xml attribute (an empty element without any).
     ''' </summary>
     Private Shared Function PreferencesOf(ByVal search As XElement) As XElement
-        Dim holder As XElement = search.Descendants("SearchUserPreferences").FirstOrDefault()
-        If holder Is Nothing OrElse String.IsNullOrEmpty(CStr(holder.Attribute("xml"))) Then Return If(holder, New XElement("SearchUserPreferences"))
+        Return Unpacked(If(search.Descendants("SearchUserPreferences").FirstOrDefault(), New XElement("SearchUserPreferences")))
+    End Function
+
+    ''' <summary>User preferences as they are stored: packed in their xml attribute, where they hold one.</summary>
+    Private Shared Function Unpacked(ByVal holder As XElement) As XElement
+        If String.IsNullOrEmpty(CStr(holder.Attribute("xml"))) Then Return holder
         Return FirstObject(CStr(holder.Attribute("xml")))
     End Function
 

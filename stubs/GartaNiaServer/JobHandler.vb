@@ -191,10 +191,10 @@ Partial Public Class JobHandler
             Case "GetOrganizationHierachyByParent"
                 Return RunItemsJob(name, p, caller)
 
-            ' ---- the search: quick search, search tab, query rules (JobHandler.Search.vb) ----
+            ' ---- the search: quick search, search tab, saved searches, contacts (JobHandler.Search.vb) ----
             Case "GetOrganizationHierachySearch", "LoadDtSearchQueryValidationRuleAll", "Save_PreferencesPerUser", "NodeBase_GetTreePath",
                  "LogUsageString", "ExplorerView_LoadByNodeType", "Search_PerformSearch", "Search_Criteria_LoadAllSharedForCurrentUser",
-                 "ExplorerView_LoadById"
+                 "ExplorerView_LoadById", "Contact_Search", "LoadFilesByNumber"
                 Return RunSearchJob(name, p, caller)
 
             ' ---- what the user may do on a record (JobHandler.Permission.vb) ----
