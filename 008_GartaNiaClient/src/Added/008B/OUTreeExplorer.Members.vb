@@ -229,6 +229,16 @@ Namespace UserInterface.OU
             RefreshList()
         End Sub
 
+        ''' <summary>
+        ''' Before a new quick search: the results' state goes back to its default, without the notice
+        ''' of more results that the last search left (resetToDefault).
+        ''' </summary>
+        Public Sub SearchResultsTemplateComboResetOnDefault(resetToDefault As Boolean)
+            If Not resetToDefault Then Return
+            MoreSearchResultsPresent = False
+            SearchMoreResultsInfoMessage = String.Empty
+        End Sub
+
         ''' <summary>Shows the rows of a search again.</summary>
         Public Sub RefreshGridAfterSearch(reloadData As Boolean, keepSelection As Boolean, searchPreference As Object)
             IsSearchResults = True

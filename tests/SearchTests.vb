@@ -1,0 +1,195 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+
+' The client's search in its main window (GartaNiaExplorer behind the licence checks, ExplorerTry)
+' against the application-server stand-in, which evaluates each search against its data: the quick
+' search box, the quick search window (by number, by title) and the address book's search; the search
+' tab with its detailed result list, a saved search with a date filter and an invalid search text.
+Public Class SearchTests
+
+    <Fact>
+    Public Sub QuickSearch_FindsFilesDocumentsAndContacts_AndGoesToAFileFoundByItsNumber()
+        Dim port = ServerStandIn.FreePort()
+        Dim server = ServerStandIn.Start(port, ServerStandIn.CopyData(), ServerStandIn.LogTo("SearchTests.server.log"))
+        Try
+            Dim output = ExplorerTry.RunInOwnProcess(port, "QuickSearch")
+            Assert.Contains("search box 'lease': Lease agreement", output)
+            Assert.Contains("file number '2026-0002': 2026-0002 Annual accounts", output)
+            Assert.Contains("file titles '2026': 2026-0001 Office lease, 2026-0002 Annual accounts", output)
+            Assert.Contains("address book 'Dahl': Karen Dahl", output)
+        Finally
+            If Not server.HasExited Then server.Kill()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SearchTab_FindsAChangedDocumentByItsNewTitle_RunsASavedSearchsDateFilter_AndRefusesAnInvalidText()
+        Dim port = ServerStandIn.FreePort()
+        Dim data = ServerStandIn.CopyData()
+        File.WriteAllText(data, File.ReadAllText(data).Replace("<Document id=""1002"" name=""Balance sheet""", "<Document id=""1002"" name=""Balance sheet 2025"""))
+        Dim server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("SearchTests.server.log"))
+        Try
+            Dim output = ExplorerTry.RunInOwnProcess(port, "SearchTab")
+            Assert.Contains("search tab '2025': 2026-0002 Annual accounts, Balance sheet 2025", output)
+            Assert.Contains("search tab '-lease': @General_ParameterFreeTextInvalid", output)
+            Assert.Contains("saved searches: Edited since November", output)
+            Assert.Contains("saved search 'Edited since November': Lease agreement, Balance sheet 2025", output)
+        Finally
+            If Not server.HasExited Then server.Kill()
+        End Try
+    End Sub
+End Class
+
+''' <summary>
+''' What the client's own message boxes say while a try runs: each is read and answered (closed) as
+''' a person would, by a timer on the window's thread.
+''' </summary>
+Public Module SearchMessages
+    Private ReadOnly _Messages As New Concurrent.ConcurrentQueue(Of String)
+
+    Public Sub Answer(explorer As Form)
+        explorer.Invoke(New MethodInvoker(Sub()
+                                              Dim watch As New Timer With {.Interval = 200}
+                                              AddHandler watch.Tick, Sub()
+                                                                         For Each box In Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
+                                                                             _Messages.Enqueue(CStr(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box)))
+                                                                             box.Close()
+                                                                         Next
+                                                                     End Sub
+                                              watch.Start()
+                                          End Sub))
+    End Sub
+
+    ''' <summary>The first message that holds text, waited for up to a minute (Nothing when none came).</summary>
+    Public Function WaitFor(text As String) As String
+        Dim stopAt = DateTime.Now.AddMinutes(1)
+        While DateTime.Now < stopAt
+            Dim found = _Messages.FirstOrDefault(Function(m) m IsNot Nothing AndAlso m.Contains(text))
+            If found IsNot Nothing Then Return found
+            Threading.Thread.Sleep(200)
+        End While
+        Return Nothing
+    End Function
+End Module
+
+''' <summary>Works the quick searches of the main window and prints what each found.</summary>
+Public Module QuickSearchTry
+    Private ReadOnly Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic
+
+    Public Sub Run(explorer As Form)
+        SearchMessages.Answer(explorer)
+        Dim tree = CType(explorer.GetType().GetProperty("OUTree", Flags).GetValue(explorer), DevComponents.AdvTree.AdvTree)
+        explorer.Invoke(New MethodInvoker(Sub() tree.SelectedNode = tree.Nodes(0)))
+        Threading.Thread.Sleep(3000)
+        ' The quick search box of the main window: the text is looked for in the documents.
+        Dim bar As Object = explorer.GetType().GetProperty("ParentFileControl", Flags).GetValue(explorer)
+        Dim before = GridItemsNow(explorer)
+        explorer.Invoke(New MethodInvoker(Sub() Member(bar, "_SearchTextBox").Text = "lease"))
+        explorer.BeginInvoke(New MethodInvoker(Sub() Member(bar, "_SearchButton").PerformClick()))
+        before = GridItems(explorer, before)
+        Console.WriteLine("search box 'lease': " & before)
+        ' The quick search window: a file by its number (located in the tree), then files by title.
+        QuickSearchFor(explorer, "2026-0002", "NumberRadioButton")
+        Console.WriteLine("file number '2026-0002': " & WaitUntil(explorer, Function() If(tree.SelectedNode Is Nothing OrElse tree.SelectedNode.Text = "Example Ltd", Nothing, tree.SelectedNode.Text)))
+        before = GridItemsNow(explorer)
+        QuickSearchFor(explorer, "2026", "FreeTextRadioButton")
+        Console.WriteLine("file titles '2026': " & GridItems(explorer, before))
+        ' The address book's search, as its search window runs it (Contact.PerformSearch).
+        Dim preference = GartaNia.Fundamentals.Model.Preferences.AddressBookSearchUserPreferences.Create(GartaNia.Client.Common.MyApplication.Provider)
+        preference.Name = "Dahl" : preference.SearchPersons = True : preference.SearchCompanies = True : preference.ContactListId = -1
+        Dim counts(3) As Integer
+        Dim contacts = GartaNia.Fundamentals.Model.AddressBook.Contact.PerformSearch(GartaNia.Client.Common.MyApplication.Provider, preference,
+            GartaNia.Fundamentals.Model.SearchFilter.SearchFilter.Create(GartaNia.Client.Common.MyApplication.Provider, New GartaNia.Fundamentals.Model.GartaNiaObjectList(Of GartaNia.Fundamentals.Model.SearchFilter.SearchFilterItem)),
+            counts(0), counts(1), counts(2), counts(3), GartaNia.Fundamentals.Model.AddressBook.Contact.SearchSource.Local_SQL, False,
+            GartaNia.Fundamentals.Enums.AB_ExplorerViewType.BothCompaniesAndPersons, False, 0, "d", "T", 0, 0, "")
+        Console.WriteLine("address book 'Dahl': " & String.Join(", ", contacts.Select(Function(c) c.DisplayName)))
+    End Sub
+
+    ''' <summary>Opens the quick search window (its ribbon button), searches files for text in the given mode.</summary>
+    Private Sub QuickSearchFor(explorer As Form, text As String, mode As String)
+        WaitUntil(explorer, Function() If(Application.OpenForms.Cast(Of Form)().Any(Function(f) f.Name = "QuickSearch"), Nothing, "closed"))
+        Dim button = CType(Member(explorer, "QuickSearchButtonItem"), DevComponents.DotNetBar.BaseItem)
+        explorer.BeginInvoke(New MethodInvoker(Sub() button.RaiseClick()))
+        Dim dialog = ExplorerTry.WaitForForm("QuickSearch")
+        dialog.Invoke(New MethodInvoker(Sub()
+                                            Member(dialog, "SearchTextBox").Text = text
+                                            Member(dialog, "FileSearchButton").Checked = True
+                                            Member(dialog, mode).Checked = True
+                                        End Sub))
+        dialog.BeginInvoke(New MethodInvoker(Sub() Member(dialog, "SearchButton").PerformClick()))
+    End Sub
+
+    ''' <summary>The items the explorer grid lists (names, in its order).</summary>
+    Public Function GridItemsNow(explorer As Form) As String
+        Return CStr(explorer.Invoke(New Func(Of String)(Function()
+                                                            Dim grid As Object = Member(explorer, "OUTreeExplorer")
+                                                            If grid Is Nothing Then Return ""
+                                                            Return String.Join(", ", Enumerable.Range(0, CInt(grid.OUItemListBindingSource.Count)).Select(Function(i) CStr(grid.GetOuItemByRowIndex(i).ItemName)))
+                                                        End Function)))
+    End Function
+
+    ''' <summary>The items the explorer grid lists once they are others than before (waited for).</summary>
+    Public Function GridItems(explorer As Form, before As String) As String
+        Return WaitUntil(explorer, Function()
+                                       Dim items = GridItemsNow(explorer)
+                                       Return If(items = before OrElse items = "", Nothing, items)
+                                   End Function)
+    End Function
+
+    ''' <summary>What read gives on the window's thread once it gives something, waited for up to half a minute.</summary>
+    Public Function WaitUntil(explorer As Form, read As Func(Of String)) As String
+        Dim stopAt = DateTime.Now.AddSeconds(30)
+        Dim result As String = Nothing
+        Do
+            Threading.Thread.Sleep(500)
+            result = CStr(explorer.Invoke(read))
+        Loop While result Is Nothing AndAlso DateTime.Now < stopAt
+        Return result
+    End Function
+
+    ''' <summary>A field (the designer's _Name) or property of the form or control.</summary>
+    Public Function Member(owner As Object, name As String) As Object
+        Dim field = If(owner.GetType().GetField("_" & name, Flags), owner.GetType().GetField(name, Flags))
+        If field IsNot Nothing Then Return field.GetValue(owner)
+        Return owner.GetType().GetProperty(name, Flags).GetValue(owner)
+    End Function
+End Module
+
+''' <summary>Works the search tab: a free text, an invalid one and a saved search; prints what each found.</summary>
+Public Module SearchTabTry
+
+    Public Sub Run(explorer As Form)
+        SearchMessages.Answer(explorer)
+        Dim tree = CType(QuickSearchTry.Member(explorer, "OUTree"), DevComponents.AdvTree.AdvTree)
+        explorer.Invoke(New MethodInvoker(Sub() tree.SelectedNode = tree.Nodes(0)))
+        explorer.Invoke(New MethodInvoker(Sub() CType(QuickSearchTry.Member(explorer, "SearchButtonItem"), DevComponents.DotNetBar.BaseItem).RaiseClick()))
+        Dim panel = CType(QuickSearchTry.Member(explorer, "SearchFilterFlowControl"), Control)
+        ' The detailed result list.
+        SearchFor(explorer, panel, "2025")
+        Console.WriteLine("search tab '2025': " & QuickSearchTry.WaitUntil(explorer, Function()
+                                                                                       Dim results As Object = QuickSearchTry.Member(explorer, "SearchResults")
+                                                                                       If results Is Nothing OrElse results.RowsCount = 0 Then Return Nothing
+                                                                                       Return String.Join(", ", CType(results.Items, IEnumerable).Cast(Of Object)().Select(Function(r) CStr(r.DisplayName)))
+                                                                                   End Function))
+        SearchFor(explorer, panel, "-lease")
+        Console.WriteLine("search tab '-lease': " & SearchMessages.WaitFor("@General_ParameterFreeTextInvalid"))
+        ' The user's saved searches; the first one opened in the panel (double click) and run.
+        explorer.Invoke(New MethodInvoker(Sub() CType(QuickSearchTry.Member(explorer, "SearchListAllButtonItem"), DevComponents.DotNetBar.BaseItem).RaiseClick()))
+        Dim saved As Object = QuickSearchTry.Member(explorer, "AllSearches")
+        Console.WriteLine("saved searches: " & CStr(explorer.Invoke(New Func(Of String)(Function() String.Join(", ", CType(saved.Grid.Rows, IEnumerable).Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)))))))
+        explorer.Invoke(New MethodInvoker(Sub() GetType(DataGridView).GetMethod("OnCellDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(saved.Grid, New Object() {New DataGridViewCellEventArgs(0, 0)})))
+        SearchFor(explorer, panel, "")
+        Console.WriteLine("saved search 'Edited since November': " & QuickSearchTry.WaitUntil(explorer, Function()
+                                                                                                         Dim found As IEnumerable = CType(QuickSearchTry.Member(explorer, "SearchResultHierarhyItems"), IEnumerable)
+                                                                                                         If found Is Nothing OrElse Not found.Cast(Of Object)().Any() Then Return Nothing
+                                                                                                         Return String.Join(", ", found.Cast(Of Object)().Select(Function(i) CStr(i.DisplayName)))
+                                                                                                     End Function))
+    End Sub
+
+    ''' <summary>Types text into the filter panel's free text and presses Enter there.</summary>
+    Private Sub SearchFor(explorer As Form, panel As Control, text As String)
+        explorer.Invoke(New MethodInvoker(Sub() CObj(panel).SearchText = text))
+        explorer.BeginInvoke(New MethodInvoker(Sub() GetType(Control).GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(panel, New Object() {New KeyEventArgs(Keys.Enter)})))
+    End Sub
+End Module
