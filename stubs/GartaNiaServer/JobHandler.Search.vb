@@ -1,10 +1,12 @@
 ' Stands in for the search of the GartaNia application server (its search engine over the database):
 ' the client's quick search and its search tab send the whole search (Search.ToXmlString: what kinds
-' of items, the free text, the title, the node the search starts in and the filter items of the
-' search tab and its templates); each request is evaluated here against the data file's tree nodes
-' and their records (files by title, number and summary, documents by name and number, both by
-' their dates, types, creators and metadata values), and the hits go back in the form the client's
-' OrganizationHierachy.PerformSearch parses. Also the query validation rules of the search box.
+' of items, the free text, the title, the node the search starts in, the filter items of the search
+' tab, its templates and saved searches); each request is evaluated here against the data file's tree
+' nodes and their records (files by title, number and summary, documents by name, both by their dates
+' created and last edited), and the hits go back in the forms the client's OrganizationHierachy and
+' Search providers parse. Also what the search needs around it: a file by its number, the path of a
+' hit in the tree, the address book's search of the data's companies and persons, the query rules,
+' result views, shared saved searches, the words searched for and the user's search preferences.
 Imports System.Globalization
 
 Partial Public Class JobHandler
@@ -27,7 +29,6 @@ Partial Public Class JobHandler
                 Return ListAnswer(_Data.Records("DtSearchQueryValidationRule"))
             Case "GetOrganizationHierachySearch"
                 Dim search As XElement = FirstObject(P_(p, "search"))
-                Console.WriteLine("SEARCHXML " & search.ToString()) 'DEBUG
                 Dim hits As List(Of XElement) = SearchNodes(search).ToList()
                 Dim limit As Integer = ResultLimit(search)
                 ' The first entry is no hit: its display name carries the server's times
@@ -36,7 +37,6 @@ Partial Public Class JobHandler
                     New XAttribute("parentId", "0"), New XAttribute("parentType", "0"), New XAttribute("created", NO_DATE), New XAttribute("createdById", "0"),
                     New XAttribute("createdByName", ""), New XAttribute("deletedByName", ""), New XAttribute("lastEdited", NO_DATE), New XAttribute("lastEditedById", "0"),
                     New XAttribute("lastEditedByName", ""), New XAttribute("sorting", "0"))
-                Console.WriteLine("SEARCHHITS " & String.Join(", ", hits.Select(Function(h) CStr(h.Attribute("name"))))) 'DEBUG
                 Return ListAnswer({statistics}.Concat(hits.Take(limit).Select(Function(n) HierarchyItem(n)))) & RESULT_SEPARATOR & (hits.Count > limit).ToString()
             Case "Search_PerformSearch"
                 ' The detailed result list of the search tab: a page of SearchResult elements, ahead
@@ -80,7 +80,7 @@ Partial Public Class JobHandler
                 Return ListAnswer(path)
             Case "ExplorerView_LoadByNodeType"
                 ' The user's views of a kind (the result views of the search tab ...): ExplorerView
-                ' records of that type (t); one view by its id.
+                ' records of that type (t); below, one view by its id.
                 Return ListAnswer(_Data.Records("ExplorerView").Where(Function(v) CStr(v.Attribute("t")) = P_(p, "type")))
             Case "ExplorerView_LoadById"
                 Return ObjectAnswer(_Data.FindRecord("ExplorerView", "id", P_(p, "explorerViewId")))
@@ -159,7 +159,7 @@ Partial Public Class JobHandler
         Dim startId As Integer = CInt(If(CStr(search.Attribute("startInNodeId")), "0"))
         Dim startType As Integer = CInt(If(CStr(search.Attribute("startInNodeType")), "0"))
         Dim filterElement As XElement = search.Element("SearchFilter")
-        Dim filters As List(Of XElement) = If(filterElement Is Nothing, New List(Of XElement), filterElement.Elements().Where(Function(f) CStr(f.Attribute("enabled")) <> "0" AndAlso CStr(f.Attribute("enabled")) <> "false").ToList())
+        Dim filters As List(Of XElement) = If(filterElement Is Nothing, New List(Of XElement), filterElement.Elements().ToList())
         Return _Data.Nodes.Where(Function(n) kinds.Contains(CStr(n.Attribute("nodeType"))) AndAlso
                                      (startId <= 0 OrElse IsBelow(n, startId, startType)) AndAlso
                                      Matches(FreeTextOf(n), freeText) AndAlso Matches(TitleOf(n), title) AndAlso Matches(DescriptionOf(n), description) AndAlso
@@ -259,11 +259,6 @@ Partial Public Class JobHandler
         Return Nothing
     End Function
 
-    ''' <summary>The table id of the node's kind, as the metadata values name it (file 5, document 10).</summary>
-    Private Shared Function TableOf(ByVal node As XElement) As String
-        Return If(CStr(node.Attribute("nodeType")) = NODETYPE_FILE, "5", If(CStr(node.Attribute("nodeType")) = NODETYPE_DOCUMENT.ToString(), "10", "0"))
-    End Function
-
     ''' <summary>A file's title (its node's name without one), a document's or folder's name.</summary>
     Private Function TitleOf(ByVal node As XElement) As String
         Return Value(RecordOf(node), "title", CStr(node.Attribute("name")))
@@ -278,16 +273,9 @@ Partial Public Class JobHandler
         Return Value(record, "summary", Value(record, "description", String.Empty))
     End Function
 
-    ''' <summary>The metadata values of the node's record (MetaDataValue records of its table and id).</summary>
-    Private Function MetaDataOf(ByVal node As XElement) As IEnumerable(Of XElement)
-        Dim table As String = TableOf(node)
-        Dim id As String = CStr(node.Attribute("id"))
-        Return _Data.Records("MetaDataValue").Where(Function(v) CStr(v.Attribute("tableId")) = table AndAlso CStr(v.Attribute("recordId")) = id)
-    End Function
-
-    ''' <summary>What the free text looks in: title or name, number, summary and the metadata values.</summary>
+    ''' <summary>What the free text looks in: name, title, number and summary (a file's description).</summary>
     Private Function FreeTextOf(ByVal node As XElement) As String
-        Return String.Join(" ", {CStr(node.Attribute("name")), TitleOf(node), NumberOf(node), DescriptionOf(node)}.Concat(MetaDataOf(node).Select(Function(v) CStr(v.Attribute("value")))))
+        Return String.Join(" ", CStr(node.Attribute("name")), TitleOf(node), NumberOf(node), DescriptionOf(node))
     End Function
 
     ''' <summary>
@@ -328,23 +316,13 @@ Partial Public Class JobHandler
                 Return InPeriod(DateOf(node, "created"), filter)
             Case "SearchFilterDateModified"
                 Return InPeriod(DateOf(node, "lastEdited"), filter)
-            Case "SearchFilterFileType"
-                Return InIdList(If(CStr(node.Attribute("fileTypeId")), Value(RecordOf(node), "typeId", "")), filter)
-            Case "SearchFilterDocumentType"
-                Return InIdList(CStr(node.Attribute("documentTypeId")), filter)
-            Case "SearchFilterUserCreated"
-                Return InIdList(Value(RecordOf(node), "createdBy", ""), filter)
-            Case "SearchFilterMetaForms"
-                ' Each field with a value: the node's value of that field holds it.
-                Return filter.Elements().All(Function(field) String.IsNullOrEmpty(CStr(field.Attribute("value"))) OrElse
-                    MetaDataOf(node).Any(Function(v) CStr(v.Attribute("fieldId")) = CStr(field.Attribute("id")) AndAlso Matches(CStr(v.Attribute("value")), CStr(field.Attribute("value")))))
         End Select
         Return True
     End Function
 
-    ''' <summary>The text a text or number filter item holds (its text or value attribute).</summary>
+    ''' <summary>The text a text or number filter item holds.</summary>
     Private Shared Function FilterText(ByVal filter As XElement) As String
-        Return If(CStr(filter.Attribute("text")), If(CStr(filter.Attribute("value")), String.Empty))
+        Return If(CStr(filter.Attribute("text")), String.Empty)
     End Function
 
     ''' <summary>
@@ -367,12 +345,6 @@ Partial Public Class JobHandler
         If Not Date.TryParse(CStr(period.Attribute(dateName)), CultureInfo.InvariantCulture, DateTimeStyles.AdjustToUniversal Or DateTimeStyles.AssumeUniversal, result) Then Return Nothing
         If result.Year < 1800 OrElse result.Year > 9000 Then Return Nothing
         Return result.Date.AddDays(CInt(If(CStr(period.Attribute(shiftName)), "0")))
-    End Function
-
-    ''' <summary>Whether id is among the ids the filter lists (an empty list passes all).</summary>
-    Private Shared Function InIdList(ByVal id As String, ByVal filter As XElement) As Boolean
-        Dim ids As List(Of String) = filter.Descendants().Select(Function(e) If(CStr(e.Attribute("id")), CStr(e.Attribute("value")))).Where(Function(v) Not String.IsNullOrEmpty(v)).ToList()
-        Return ids.Count = 0 OrElse ids.Contains(id)
     End Function
 
 #End Region
