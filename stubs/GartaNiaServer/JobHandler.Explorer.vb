@@ -48,7 +48,7 @@ Partial Public Class JobHandler
                 Return ObjectAnswer(_Data.Records("UserDefinedMenu").FirstOrDefault(Function(r) CStr(r.Attribute("typeId")) = P_(p, "typeId") AndAlso
                     CStr(r.Attribute("nodeType")) = P_(p, "nodeType") AndAlso CStr(r.Attribute("menuStyle")) = P_(p, "menuStyle")))
             Case "SearchCriteria_LoadByType"
-                Return ListAnswer(_Data.Records("SearchCriteria").Where(Function(r) CStr(r.Attribute("type")) = P_(p, "searchCriteriaType")))
+                Return ListAnswer(_Data.Records("SearchCriteria").Where(Function(r) CStr(r.Attribute("searchCriteriaType")) = P_(p, "searchCriteriaType")))
             Case "LoadAllByUserId"
                 Return DictionaryOfLists(_Data.Records("UserPreferences").Where(Function(r) CStr(r.Attribute("userId")) = P_(p, "userId")), "type", "UserPreferencesEnum")
             Case "CustomSendTo_Command_LoadAllByCurrentUserId"
