@@ -1,4 +1,4 @@
-' Stands in for the job dispatcher of the GartaNia application server: reads the parameters of
+﻿' Stands in for the job dispatcher of the GartaNia application server: reads the parameters of
 ' the request XML the client's WebService provider writes (&lt;params&gt;&lt;param name=".." value=".."/&gt;...),
 ' runs the job from the data file and returns the answer text in the form the provider parses:
 ' "" for Nothing, plain text for numbers and flags, &lt;object&gt;&lt;Element .../&gt;&lt;/object&gt; for one
@@ -14,6 +14,7 @@ Partial Public Class JobHandler
     Private ReadOnly _Data As DataStore
     ' Sessions seen, by the InstanceGUID of the header: who used it and when.
     Private ReadOnly _Sessions As New Dictionary(Of String, DateTime)(StringComparer.OrdinalIgnoreCase)
+    Private ReadOnly _SessionUsers As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
 
     Public Sub New(ByVal data As DataStore)
         _Data = data
@@ -57,6 +58,7 @@ Partial Public Class JobHandler
                 answer = ExceptionAnswer("UserNotFoundException", refusal, refusal & " (WebService.PerformAuthentication)")
             Else
                 If Not String.IsNullOrEmpty(caller.InstanceGuid) Then _Sessions(caller.InstanceGuid) = DateTime.Now
+                If Not String.IsNullOrEmpty(caller.InstanceGuid) AndAlso Not String.IsNullOrEmpty(caller.UserName) Then _SessionUsers(caller.InstanceGuid) = caller.UserName.ToLowerInvariant()
                 answer = RunJob(name, p, caller)
             End If
         Catch ex As Exception
@@ -127,7 +129,10 @@ Partial Public Class JobHandler
             ' ---- licence seats: other sessions used within the last minutes ----
             Case "GetCountOtherActiveUser"
                 Dim since As DateTime = DateTime.Now.AddMinutes(-ACTIVE_SESSION_MINUTES)
-                Return _Sessions.Where(Function(s) s.Value >= since AndAlso Not String.Equals(s.Key, P_(p, "guid"), StringComparison.OrdinalIgnoreCase)).Count().ToString()
+                ' A user counts once, however many sessions it holds (each clone of a client's
+                ' provider opens a session of its own); a session without a user counts by itself.
+                Return _Sessions.Where(Function(s) s.Value >= since AndAlso Not String.Equals(s.Key, P_(p, "guid"), StringComparison.OrdinalIgnoreCase)).
+                    Select(Function(s) If(_SessionUsers.ContainsKey(s.Key), "user:" & _SessionUsers(s.Key), s.Key)).Distinct().Count().ToString()
 
             ' ---- the organisation tree, files and documents ----
             Case "NodeBase_LoadTreeLevel"
@@ -190,6 +195,10 @@ Partial Public Class JobHandler
             ' ---- the items of the explorer grid under a tree node (JobHandler.Items.vb) ----
             Case "GetOrganizationHierachyByParent"
                 Return RunItemsJob(name, p, caller)
+
+            ' ---- the client's document jobs: files, folders, documents and their versions (JobHandler.Documents.vb) ----
+            Case "Save", "FileFolder_Save"
+                Return RunDocumentJob(name, p, caller)
 
             ' ---- what the user may do on a record (JobHandler.Permission.vb) ----
             Case "LoadPermission", "HasPermission"

@@ -1,4 +1,4 @@
-' The client's actions (new file, new file folder, edit document), icons, web-service request holder,
+﻿' The client's actions (new file, new file folder, edit document), icons, web-service request holder,
 ' exception window and import limits that no file of the sources holds (the action runner and
 ' ActionBase are in 040, whose ExecuteSql dialog names Action.OpenerType). Written from their callers
 ' in 003 (and 008, 015 where they share them): only the members they use.
@@ -17,7 +17,7 @@ Namespace Global.GartaNia.Client.ActionModel
         End Function
 
         Protected Overrides Function ExecuteJob() As System.Windows.Forms.DialogResult
-            If Job <> Global.GartaNia.Fundamentals.Enums.Job.NewFile Then Return System.Windows.Forms.DialogResult.Cancel
+            If Job <> Global.GartaNia.Fundamentals.Enums.Job.NewFile AndAlso Job <> Global.GartaNia.Fundamentals.Enums.Job.FileCreate Then Return System.Windows.Forms.DialogResult.Cancel
             Dim provider As Global.GartaNia.Fundamentals.Model.Provider = Global.GartaNia.Client.Common.MyApplication.Provider
             Using dialog As New Global.GartaNia.Client.UI.Forms.File.NewFileDialog(Id, Type)
                 If dialog.ShowDialog(System.Windows.Forms.Form.ActiveForm) <> System.Windows.Forms.DialogResult.OK OrElse dialog.SelectedFileTypeId = 0 Then
@@ -32,7 +32,10 @@ Namespace Global.GartaNia.Client.ActionModel
                 If fileType IsNot Nothing Then form = Global.GartaNia.Functions.MetaFormCache.MetaForm(provider, fileType.DesignId)
                 Dim design As Global.GartaNia.Client.UserInterface.Designer.FileFormDesign = GetDesign(form, file, Global.GartaNia.Client.UserInterface.Designer.NewModelFormDesignBase.OpenFormMode.NewModelWithPrefixInTitleAndLocalNum)
                 Dim result As System.Windows.Forms.DialogResult = Global.GartaNia.Client.CommonFunctions.OpenGartaniaObjectDocument(design.Key, design, Global.GartaNia.Client.Label.GetLabel("@General_File"))
-                If result = System.Windows.Forms.DialogResult.OK Then ActionId = design.File.Id
+                If result = System.Windows.Forms.DialogResult.OK Then
+                    ActionId = design.File.Id
+                    ActionTree.RefreshChildren(Tree, Id, Type)
+                End If
                 Return result
             End Using
         End Function
@@ -48,7 +51,7 @@ Namespace Global.GartaNia.Client.ActionModel
         Public Property CurrentFileFolder As Global.GartaNia.Fundamentals.Model.FileFolder
 
         Protected Overrides Function ExecuteJob() As System.Windows.Forms.DialogResult
-            If Job <> Global.GartaNia.Fundamentals.Enums.Job.NewFileFolder Then Return System.Windows.Forms.DialogResult.Cancel
+            If Job <> Global.GartaNia.Fundamentals.Enums.Job.NewFileFolder AndAlso Job <> Global.GartaNia.Fundamentals.Enums.Job.FileFolderCreate Then Return System.Windows.Forms.DialogResult.Cancel
             Dim folder As Global.GartaNia.Fundamentals.Model.FileFolder = Global.GartaNia.Fundamentals.Model.FileFolder.Create(Global.GartaNia.Client.Common.MyApplication.Provider)
             folder.ParentId = Id
             folder.ParentType = Type
@@ -57,6 +60,7 @@ Namespace Global.GartaNia.Client.ActionModel
                 If result = System.Windows.Forms.DialogResult.OK Then
                     CurrentFileFolder = editField.FileFolder
                     ActionId = editField.FileFolder.Id
+                    ActionTree.RefreshChildren(Tree, Id, Type)
                 End If
                 Return result
             End Using
