@@ -131,6 +131,8 @@ Partial Public Class JobHandler
 
             ' ---- the organisation tree, files and documents ----
             Case "NodeBase_LoadTreeLevel"
+                Dim addressBookLevel As IEnumerable(Of XElement) = AddressBookTreeLevel(p)
+                If addressBookLevel IsNot Nothing Then Return ListAnswer(addressBookLevel)
                 Return ListAnswer(TreeLevel(CInt(P_(p, "parentId")), CInt(P_(p, "parentType")), P_(p, "showDocuments") = "1"))
             Case "NodeBase_LoadByIdAndType"
                 Return ObjectAnswer(WithHasChildren(_Data.Nodes.FirstOrDefault(Function(n) CStr(n.Attribute("id")) = P_(p, "id") AndAlso CStr(n.Attribute("nodeType")) = P_(p, "nodeType")), True))
@@ -190,6 +192,13 @@ Partial Public Class JobHandler
             ' ---- the items of the explorer grid under a tree node (JobHandler.Items.vb) ----
             Case "GetOrganizationHierachyByParent"
                 Return RunItemsJob(name, p, caller)
+
+            ' ---- the address book: contact types, contacts, groups, letter mailing lists (JobHandler.AddressBook.vb) ----
+            Case "ExplorerView_LoadByType", "ExplorerView_LoadById", "ExplorerViewUserRelation_GetRelationForUserAndNode", "ExplorerViewUserRelation_Save", "LoadAllContactType", "LoadAllInUseContactType", "Contact_LoadByContactTypeId", "Contact_LoadById", "Contact_LoadPersonsByCompanyId",
+                 "Contact_LoadPrimaryPersonByCompanyId", "Contact_Save", "Contact_Delete", "Contact_MultipleDelete", "DisableContact", "EnableContact",
+                 "AttachPersonToCompany", "DeleteCompanyPersonRelation", "EnablePrimaryContact", "DisablePrimaryContact",
+                 "Group_Model_LoadById", "User_LoadUsersByGroupId", "User_LoadByGroupId", "Group_CheckName", "Group_Save", "Group_AddUser", "Group_RemoveUser", "Group_Delete"
+                Return RunAddressBookJob(name, p, caller)
 
             ' ---- what the user may do on a record (JobHandler.Permission.vb) ----
             Case "LoadPermission", "HasPermission"

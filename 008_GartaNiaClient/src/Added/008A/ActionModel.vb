@@ -133,7 +133,7 @@ Namespace ActionModel
         Public Shared Function HasABPermission(contactTypeId As Integer, func As Function_AB) As Boolean
             Dim provider As Fundamentals.Model.Provider = Common.MyApplication.Provider
             If provider Is Nothing Then Return False
-            Dim permission As Fundamentals.Model.Permission.PermissionHashTable = Fundamentals.Model.Permission.Permission.LoadPermission(provider, Fundamentals.Enums.TableId.ContactType, contactTypeId)
+            Dim permission As Fundamentals.Model.Permission.PermissionHashTable = Fundamentals.Model.Permission.Permission.LoadPermission(provider, Fundamentals.Enums.TableId.AB_ContactType, contactTypeId)
             If permission Is Nothing Then Return False
             Select Case func
                 Case Function_AB.EditContact

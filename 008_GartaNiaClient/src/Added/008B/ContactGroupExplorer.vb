@@ -87,6 +87,14 @@ Namespace UserInterface.Contact
                                                      End Sub
             Dim searchPanel As New Panel() With {.Dock = DockStyle.Top, .Height = 24}
             searchPanel.Controls.Add(SearchContactTextBoxItem)
+            ' The view buttons beside the search box: companies, persons, the column views.
+            Dim viewBar As New DevComponents.DotNetBar.Bar() With {.Dock = DockStyle.Right, .Width = 260}
+            ShowCompanyButtonItem.Text = Client.Label.GetLabel("@General_Company")
+            ShowPersonButtonItem.Text = Client.Label.GetLabel("@General_Person")
+            viewBar.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {ShowCompanyButtonItem, ShowPersonButtonItem, ABColumnViewButtonItem})
+            searchPanel.Controls.Add(viewBar)
+            AddHandler ShowCompanyButtonItem.Click, Sub(sender As Object, e As EventArgs) ShowView(Fundamentals.Enums.TableId.Company)
+            AddHandler ShowPersonButtonItem.Click, Sub(sender As Object, e As EventArgs) ShowView(Fundamentals.Enums.TableId.Person)
             Controls.Add(ItemsGridView)
             Controls.Add(RelatedProjectsTreeExplorer)
             Controls.Add(RootItemsGridView)
@@ -338,6 +346,8 @@ Namespace UserInterface.Contact
             Dim contacts As IEnumerable(Of Fundamentals.Model.AddressBook.Contact)
             If FlagGetContactsFromTempListOfContacts AndAlso TempListOfContacts IsNot Nothing Then
                 contacts = TempListOfContacts
+            ElseIf ShowItemsOfSelectedNode(provider) Then
+                Return
             Else
                 Dim contactTypeId As Integer = GetSelectedContactTypeTreeNodeId()
                 If contactTypeId = 0 Then
@@ -348,6 +358,40 @@ Namespace UserInterface.Contact
             End If
             ShowItems(ExtractContacts(contacts, Nothing, AB_ExplorerViewType).Values.Where(AddressOf MatchesCurrentChar).Cast(Of Object)())
         End Sub
+
+        ''' <summary>
+        ''' Lists what a tree node other than a contact type holds: all users and groups, the groups
+        ''' of a group root, the members and child groups of a group, the entries of a letter mailing
+        ''' list. False for a node whose rows are contacts.
+        ''' </summary>
+        Private Function ShowItemsOfSelectedNode(provider As Fundamentals.Model.Provider) As Boolean
+            Dim node As DevComponents.AdvTree.Node = _ContactTree?.SelectedNode
+            If node Is Nothing Then Return False
+            Select Case _ContactTree.GetTypeNode(node)
+                Case UI.GartaniaTreeView.ContactTypeTreeView.CurrentTypeNode.AllUsers
+                    ShowItems(Fundamentals.Model.Users.User.LoadAll(provider).Select(Function(u) CObj(New UserAndGroupItem(u))).
+                              Concat(Fundamentals.Model.Users.Group.LoadAll(provider).Select(Function(g) CObj(New UserAndGroupItem(g)))))
+                Case UI.GartaniaTreeView.ContactTypeTreeView.CurrentTypeNode.Groups, UI.GartaniaTreeView.ContactTypeTreeView.CurrentTypeNode.UserGroup,
+                     UI.GartaniaTreeView.ContactTypeTreeView.CurrentTypeNode.LocalGroup, UI.GartaniaTreeView.ContactTypeTreeView.CurrentTypeNode.ADGroup,
+                     UI.GartaniaTreeView.ContactTypeTreeView.CurrentTypeNode.EntraIdGroup
+                    Dim rows As New List(Of Object)
+                    Dim group As Fundamentals.Model.Nodes.GroupNode = TryCast(node.Tag, Fundamentals.Model.Nodes.GroupNode)
+                    If group IsNot Nothing Then
+                        Dim members As Fundamentals.Model.Users.Group = Fundamentals.Model.Users.Group.LoadById(provider, group.Id)
+                        If members IsNot Nothing AndAlso members.Users IsNot Nothing Then rows.AddRange(members.Users.Select(Function(u) CObj(New UserAndGroupItem(u))))
+                    End If
+                    If node.Nodes.Count = 1 AndAlso node.Nodes(0).Name = "__dummy__" Then _ContactTree.LoadChildNodes(node)
+                    For Each child As DevComponents.AdvTree.Node In node.Nodes
+                        If TypeOf child.Tag Is Fundamentals.Model.Nodes.GroupNode Then rows.Add(New UserAndGroupItem(Fundamentals.Model.Users.Group.LoadById(provider, DirectCast(child.Tag, Fundamentals.Model.Nodes.GroupNode).Id)))
+                    Next
+                    ShowItems(rows)
+                Case UI.GartaniaTreeView.ContactTypeTreeView.CurrentTypeNode.LetterMailingList
+                    FillGridWithLetterMailingLists()
+                Case Else
+                    Return False
+            End Select
+            Return True
+        End Function
 
         ''' <summary>Lists all contacts of the type (no first-letter filter).</summary>
         Public Sub ShowAll()
@@ -447,6 +491,12 @@ Namespace UserInterface.Contact
             ShowCompanyButtonItem.Checked = tableId = Fundamentals.Enums.TableId.Company
             ShowPersonButtonItem.Checked = Not ShowCompanyButtonItem.Checked
             AB_ExplorerViewType = If(ShowCompanyButtonItem.Checked, Fundamentals.Enums.AB_ExplorerViewType.Companies, Fundamentals.Enums.AB_ExplorerViewType.Persons)
+        End Sub
+
+        ''' <summary>The companies or the persons of the list (a view button clicked), listed again.</summary>
+        Private Sub ShowView(tableId As Fundamentals.Enums.TableId)
+            SetCheckedRadioButton(tableId)
+            RefreshGrid(False, CurrentChar)
         End Sub
 
         ''' <summary>Stores the view as the user's address book view setting.</summary>

@@ -134,9 +134,9 @@ Namespace UI.GartaniaTreeView
                          Fundamentals.Enums.VirtualNodeType.ContactADGroupRoot, Fundamentals.Enums.VirtualNodeType.ContactEntraIdGroupRoot
                         Return Fundamentals.Model.Nodes.GroupNode.LoadTreeLevel(Provider, model.Id, model.NodeType)
                     Case Fundamentals.Enums.VirtualNodeType.LetterMailingListsRoot
-                        Return Fundamentals.Model.Nodes.LetterMailingListNode.LoadTreeLevel(Provider, 0, model.NodeType)
+                        Return Fundamentals.Model.Nodes.LetterMailingListNode.LoadTreeLevel(Provider, model.Id, model.NodeType)
                     Case Fundamentals.Enums.VirtualNodeType.SearchCriteriaRoot
-                        Return Fundamentals.Model.Nodes.SearchCriteriaNode.LoadTreeLevel(Provider, 0, model.NodeType)
+                        Return Fundamentals.Model.Nodes.SearchCriteriaNode.LoadTreeLevel(Provider, model.Id, model.NodeType)
                 End Select
             End If
             If TypeOf model Is Fundamentals.Model.Nodes.GroupNode Then Return Fundamentals.Model.Nodes.GroupNode.LoadTreeLevel(Provider, model.Id, model.NodeType)
