@@ -482,9 +482,11 @@ Public Class CVRApiFunctions
 				httpWebRequest.ContentLength = 0
 			End If
 
-			Dim responseStream As IO.Stream = httpWebRequest.GetResponse().GetResponseStream()
-			' The whole response is read into one string for the JSON deserialiser.
-			Return New IO.StreamReader(responseStream).ReadToEnd()
+			' The whole response is read into one string for the JSON deserialiser. The response is
+			' closed after, so that its connection is free for the next call to the register.
+			Using response As WebResponse = httpWebRequest.GetResponse(), reader As New IO.StreamReader(response.GetResponseStream())
+				Return reader.ReadToEnd()
+			End Using
 
 		Catch ex As WebException
 			Dim isLogged As Boolean = False

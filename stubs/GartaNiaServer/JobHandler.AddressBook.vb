@@ -43,6 +43,11 @@ Partial Public Class JobHandler
                 _Data.AddRecord(relation)
                 Return id.ToString()
 
+            ' ---- the user-defined menu of a contact list's contacts (none unless the data holds one) ----
+            Case "UserDefinedMenu_LoadByTypeIdAndType"
+                Return ObjectAnswer(_Data.Records("UserDefinedMenu").FirstOrDefault(Function(m) CStr(m.Attribute("typeId")) = P_(p, "typeId") AndAlso
+                    CStr(m.Attribute("nodeType")) = P_(p, "nodeType") AndAlso CStr(m.Attribute("menuStyle")) = P_(p, "menuStyle")))
+
             ' ---- contact types ----
             Case "LoadAllContactType", "LoadAllInUseContactType"
                 Return ListAnswer(_Data.Records("ContactType"))
@@ -57,6 +62,9 @@ Partial Public Class JobHandler
                 Return ListAnswer(Contacts(TABLEID_PERSON).Where(Function(c) CStr(c.Attribute("parentId")) = P_(p, "companyId")).Select(AddressOf WithCompanyName))
             Case "Contact_LoadPrimaryPersonByCompanyId"
                 Return ObjectAnswer(Contacts(TABLEID_PERSON).FirstOrDefault(Function(c) CStr(c.Attribute("parentId")) = P_(p, "companyId") AndAlso CStr(c.Attribute("isPrimary")) = "1"))
+            Case "Contact_InUse"
+                ' In use while a letter mailing list holds it.
+                Return _Data.Records("LetterMailingListEntry").Any(Function(e) CStr(e.Attribute("contactId")) = P_(p, "contactId")).ToString()
             Case "Contact_Save"
                 Return SaveContact(FirstObject(P_(p, "contact")), caller)
             Case "Contact_Delete"
@@ -95,9 +103,9 @@ Partial Public Class JobHandler
                 End If
                 Return String.Empty
             Case "EnablePrimaryContact", "DisablePrimaryContact"
-                Dim person As XElement = FindContact(P_(p, "contactId"))
-                If person Is Nothing Then Return String.Empty
-                If name = "EnablePrimaryContact" Then ClearPrimaryPerson(CStr(person.Attribute("parentId")))
+                Dim person As XElement = FindContact(P_(p, "personId"))
+                If person Is Nothing OrElse CStr(person.Attribute("parentId")) <> P_(p, "companyId") Then Return String.Empty
+                If name = "EnablePrimaryContact" Then ClearPrimaryPerson(P_(p, "companyId"))
                 person.SetAttributeValue("isPrimary", If(name = "EnablePrimaryContact", "1", "0"))
                 _Data.Save()
                 Return String.Empty

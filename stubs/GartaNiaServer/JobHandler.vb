@@ -194,8 +194,8 @@ Partial Public Class JobHandler
                 Return RunItemsJob(name, p, caller)
 
             ' ---- the address book: contact types, contacts, groups, letter mailing lists (JobHandler.AddressBook.vb) ----
-            Case "ExplorerView_LoadByType", "ExplorerView_LoadById", "ExplorerViewUserRelation_GetRelationForUserAndNode", "ExplorerViewUserRelation_Save", "LoadAllContactType", "LoadAllInUseContactType", "Contact_LoadByContactTypeId", "Contact_LoadById", "Contact_LoadPersonsByCompanyId",
-                 "Contact_LoadPrimaryPersonByCompanyId", "Contact_Save", "Contact_Delete", "Contact_MultipleDelete", "DisableContact", "EnableContact",
+            Case "ExplorerView_LoadByType", "ExplorerView_LoadById", "UserDefinedMenu_LoadByTypeIdAndType", "ExplorerViewUserRelation_GetRelationForUserAndNode", "ExplorerViewUserRelation_Save", "LoadAllContactType", "LoadAllInUseContactType", "Contact_LoadByContactTypeId", "Contact_LoadById", "Contact_LoadPersonsByCompanyId",
+                 "Contact_LoadPrimaryPersonByCompanyId", "Contact_InUse", "Contact_Save", "Contact_Delete", "Contact_MultipleDelete", "DisableContact", "EnableContact",
                  "AttachPersonToCompany", "DeleteCompanyPersonRelation", "EnablePrimaryContact", "DisablePrimaryContact",
                  "Group_Model_LoadById", "User_LoadUsersByGroupId", "User_LoadByGroupId", "Group_CheckName", "Group_Save", "Group_AddUser", "Group_RemoveUser", "Group_Delete"
                 Return RunAddressBookJob(name, p, caller)

@@ -129,20 +129,25 @@ Namespace ActionModel
     Partial Public Class ContactAction
         Inherits ActionBase
 
-        ''' <summary>Whether the current user has the address book function on contacts of the contact type.</summary>
+        ''' <summary>
+        ''' Whether the current user has the address book function on contacts of the contact type:
+        ''' by the contact type's permissions, or by the user's module roles when the address book
+        ''' uses those (Contact.HasABPermission decides, as for the main window's ribbon).
+        ''' </summary>
         Public Shared Function HasABPermission(contactTypeId As Integer, func As Function_AB) As Boolean
             Dim provider As Fundamentals.Model.Provider = Common.MyApplication.Provider
             If provider Is Nothing Then Return False
             Dim permission As Fundamentals.Model.Permission.PermissionHashTable = Fundamentals.Model.Permission.Permission.LoadPermission(provider, Fundamentals.Enums.TableId.AB_ContactType, contactTypeId)
-            If permission Is Nothing Then Return False
+            Dim abFunction As Fundamentals.Enums.Function
             Select Case func
                 Case Function_AB.EditContact
-                    Return permission.HasPermission(Fundamentals.Enums.Function.AB_ModifyContacts)
+                    abFunction = Fundamentals.Enums.Function.AB_ModifyContacts
                 Case Function_AB.ViewDisabledContact
-                    Return permission.HasPermission(Fundamentals.Enums.Function.AB_ViewDisabledContacts)
+                    abFunction = Fundamentals.Enums.Function.AB_ViewDisabledContacts
                 Case Else
-                    Return permission.HasPermission(Fundamentals.Enums.Function.AB_ViewContacts)
+                    abFunction = Fundamentals.Enums.Function.AB_ViewContacts
             End Select
+            Return Fundamentals.Model.AddressBook.Contact.HasABPermission(permission, CommonFunctions.GeneralPermission, abFunction)
         End Function
     End Class
 

@@ -14,8 +14,9 @@ Namespace UI.GartaniaTreeView
             GartaNiaAddressBook
             ExternalAddressBook
             ContactType
+            ' The contact list (contact type) node: its grid lists the list's companies and persons.
+            Companies = ContactType
             Company
-            Companies
             Persons
             ContactGroup
             CompanyContactItems
@@ -155,22 +156,8 @@ Namespace UI.GartaniaTreeView
             If TypeOf model Is Fundamentals.Model.Nodes.LetterMailingListNode Then Return CurrentTypeNode.LetterMailingList
             If TypeOf model Is Fundamentals.Model.Nodes.LetterMailingListEntryNode Then Return CurrentTypeNode.LetterMailingListEntry
             If TypeOf model Is Fundamentals.Model.Nodes.SearchCriteriaNode Then Return CurrentTypeNode.SearchCriteria
-            If TypeOf model Is Fundamentals.Model.Nodes.GroupNode Then
-                Select Case GetTypeNode(GetRoot(node))
-                    Case CurrentTypeNode.LocalGroup, CurrentTypeNode.ADGroup, CurrentTypeNode.EntraIdGroup
-                        Return GetTypeNode(GetRoot(node))
-                    Case Else
-                        Return CurrentTypeNode.UserGroup
-                End Select
-            End If
+            If TypeOf model Is Fundamentals.Model.Nodes.GroupNode Then Return CurrentTypeNode.UserGroup
             Return CurrentTypeNode.None
-        End Function
-
-        Private Shared Function GetRoot(node As DevComponents.AdvTree.Node) As DevComponents.AdvTree.Node
-            While node IsNot Nothing AndAlso node.Parent IsNot Nothing
-                node = node.Parent
-            End While
-            Return node
         End Function
 
         ''' <summary>The kind of the selected node.</summary>

@@ -246,7 +246,7 @@ Namespace UserInterface.Forms
                                 ' here; other table ids leave both unassigned before the action
                                 ' runs.
                                 Select Case ContactItem.TableId
-                                    Case TableId.AddressBookPerson
+                                    Case TableId.Person
                                         NodeType = NodeType.WebUserGroupFolder
                                         'Person
                                         If ShowProperties Then
@@ -479,7 +479,7 @@ Namespace UserInterface.Forms
                     Dim JobType As GartaNia.Fundamentals.Enums.Job
                     Dim NodeType As GartaNia.Fundamentals.Enums.NodeType
                     Select Case ContactItem.TableId
-                        Case TableId.AddressBookPerson
+                        Case TableId.Person
                             ' A person maps to WebUserGroupFolder and a company to
                             ' UserGroupFolder; other table ids leave NodeType unassigned.
                             NodeType = NodeType.WebUserGroupFolder

@@ -192,7 +192,7 @@ Namespace UserInterface.Forms
             If IsUserAllowedDeleteSelectedContacts Then
 
                 For Each contactItem As ContactItem In selectedContactItemList
-                    If DependencyCache.InUse(My.MyApplication.Provider, NodeType.AddressBookContact, ContactDependenceList, contactItem.ContactId, "") Then
+                    If DependencyCache.InUse(My.MyApplication.Provider, NodeType.Contact, ContactDependenceList, contactItem.ContactId, "") Then
                         Return False
                     End If
                 Next

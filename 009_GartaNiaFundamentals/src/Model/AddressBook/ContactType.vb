@@ -414,17 +414,17 @@ Namespace Model.AddressBook
 				' These attributes are read only when present, so XML without them still loads and
 				' the properties keep 0 or False. The first five values and exportList are read
 				' unconditionally.
-				If (currentElement.Attributes.Item("contextMenuId") IsNot Nothing) Then .ContextMenuId = GetInteger(currentElement, "contextMenuId")
-				If (currentElement.Attributes.Item("propertiesMenuId") IsNot Nothing) Then .PropertiesMenuId = GetInteger(currentElement, "propertiesMenuId")
-				If (currentElement.Attributes.Item("ribbonMenuId") IsNot Nothing) Then .RibbonMenuId = GetInteger(currentElement, "ribbonMenuId")
+				If (currentElement.Attributes("contextMenuId") IsNot Nothing) Then .ContextMenuId = GetInteger(currentElement, "contextMenuId")
+				If (currentElement.Attributes("propertiesMenuId") IsNot Nothing) Then .PropertiesMenuId = GetInteger(currentElement, "propertiesMenuId")
+				If (currentElement.Attributes("ribbonMenuId") IsNot Nothing) Then .RibbonMenuId = GetInteger(currentElement, "ribbonMenuId")
 				.ExportList = GetBoolean(currentElement, "exportList")
-				If (currentElement.Attributes.Item("listIconId") IsNot Nothing) Then .ListIconId = GetInteger(currentElement, "listIconId")
-				If (currentElement.Attributes.Item("companyIconId") IsNot Nothing) Then .CompanyIconId = GetInteger(currentElement, "companyIconId")
-				If (currentElement.Attributes.Item("primarycompanyIconId") IsNot Nothing) Then .PrimaryCompanyIconId = GetInteger(currentElement, "primarycompanyIconId")
-				If (currentElement.Attributes.Item("primaryPersonIconId") IsNot Nothing) Then .PrimaryPersonIconId = GetInteger(currentElement, "primaryPersonIconId")
-				If (currentElement.Attributes.Item("personIconId") IsNot Nothing) Then .PersonIconId = GetInteger(currentElement, "personIconId")
-				If (currentElement.Attributes.Item("hasPermission") IsNot Nothing) Then .HasPermission = GetBoolean(currentElement, "hasPermission")
-				If (currentElement.Attributes.Item("columnViewId") IsNot Nothing) Then .ColumnViewId = GetInteger(currentElement, "columnViewId")
+				If (currentElement.Attributes("listIconId") IsNot Nothing) Then .ListIconId = GetInteger(currentElement, "listIconId")
+				If (currentElement.Attributes("companyIconId") IsNot Nothing) Then .CompanyIconId = GetInteger(currentElement, "companyIconId")
+				If (currentElement.Attributes("primarycompanyIconId") IsNot Nothing) Then .PrimaryCompanyIconId = GetInteger(currentElement, "primarycompanyIconId")
+				If (currentElement.Attributes("primaryPersonIconId") IsNot Nothing) Then .PrimaryPersonIconId = GetInteger(currentElement, "primaryPersonIconId")
+				If (currentElement.Attributes("personIconId") IsNot Nothing) Then .PersonIconId = GetInteger(currentElement, "personIconId")
+				If (currentElement.Attributes("hasPermission") IsNot Nothing) Then .HasPermission = GetBoolean(currentElement, "hasPermission")
+				If (currentElement.Attributes("columnViewId") IsNot Nothing) Then .ColumnViewId = GetInteger(currentElement, "columnViewId")
 			End With
 
 			Return output
@@ -463,16 +463,16 @@ Namespace Model.AddressBook
 				.ProfileId = GetInteger(currentElement, "profileId")
 				.PersonDesignId = GetInteger(currentElement, "personDesignId")
 				' Same optional-attribute rule as FromXml, without columnViewId.
-				If (currentElement.Attributes.Item("contextMenuId") IsNot Nothing) Then .ContextMenuId = GetInteger(currentElement, "contextMenuId")
-				If (currentElement.Attributes.Item("propertiesMenuId") IsNot Nothing) Then .PropertiesMenuId = GetInteger(currentElement, "propertiesMenuId")
-				If (currentElement.Attributes.Item("ribbonMenuId") IsNot Nothing) Then .RibbonMenuId = GetInteger(currentElement, "ribbonMenuId")
+				If (currentElement.Attributes("contextMenuId") IsNot Nothing) Then .ContextMenuId = GetInteger(currentElement, "contextMenuId")
+				If (currentElement.Attributes("propertiesMenuId") IsNot Nothing) Then .PropertiesMenuId = GetInteger(currentElement, "propertiesMenuId")
+				If (currentElement.Attributes("ribbonMenuId") IsNot Nothing) Then .RibbonMenuId = GetInteger(currentElement, "ribbonMenuId")
 				.ExportList = GetBoolean(currentElement, "exportList")
-				If (currentElement.Attributes.Item("listIconId") IsNot Nothing) Then .ListIconId = GetInteger(currentElement, "listIconId")
-				If (currentElement.Attributes.Item("companyIconId") IsNot Nothing) Then .CompanyIconId = GetInteger(currentElement, "companyIconId")
-				If (currentElement.Attributes.Item("primarycompanyIconId") IsNot Nothing) Then .PrimaryCompanyIconId = GetInteger(currentElement, "primarycompanyIconId")
-				If (currentElement.Attributes.Item("primaryPersonIconId") IsNot Nothing) Then .PrimaryPersonIconId = GetInteger(currentElement, "primaryPersonIconId")
-				If (currentElement.Attributes.Item("personIconId") IsNot Nothing) Then .PersonIconId = GetInteger(currentElement, "personIconId")
-				If (currentElement.Attributes.Item("hasPermission") IsNot Nothing) Then .HasPermission = GetBoolean(currentElement, "hasPermission")
+				If (currentElement.Attributes("listIconId") IsNot Nothing) Then .ListIconId = GetInteger(currentElement, "listIconId")
+				If (currentElement.Attributes("companyIconId") IsNot Nothing) Then .CompanyIconId = GetInteger(currentElement, "companyIconId")
+				If (currentElement.Attributes("primarycompanyIconId") IsNot Nothing) Then .PrimaryCompanyIconId = GetInteger(currentElement, "primarycompanyIconId")
+				If (currentElement.Attributes("primaryPersonIconId") IsNot Nothing) Then .PrimaryPersonIconId = GetInteger(currentElement, "primaryPersonIconId")
+				If (currentElement.Attributes("personIconId") IsNot Nothing) Then .PersonIconId = GetInteger(currentElement, "personIconId")
+				If (currentElement.Attributes("hasPermission") IsNot Nothing) Then .HasPermission = GetBoolean(currentElement, "hasPermission")
 			End With
 
 			Return output
