@@ -191,6 +191,13 @@ Partial Public Class JobHandler
             Case "GetOrganizationHierachyByParent"
                 Return RunItemsJob(name, p, caller)
 
+            ' ---- the other tabs: tasks, alerts and subscriptions, agenda, journal, digital post, mail lists, publishing (JobHandler.Tabs.vb) ----
+            Case "LoadAllNotificationsByType", "LoadAllNotificationsByTypeAndUser", "LoadAllNotificationsByList", "LoadNotificationById", "SaveNotification",
+                 "DeleteNotification", "MoveTask", "TaskList_LoadById", "TaskList_Save", "TaskType_LoadById", "UserInformation_LoadById",
+                 "JobSubscriptionSave", "JobSubscriptionLoadByObject", "JobSubscriptionGetAllByObject", "JobSubscriptionDelete",
+                 "Alert_LoadActive", "Alert_LoadNew", "AlertLoadActiveDesktopAlerts", "Alert_LoadCompleted", "Alert_LoadById", "Alert_Save", "Alert_Complete", "Alert_Delete"
+                Return RunTabsJob(name, p, caller)
+
             ' ---- what the user may do on a record (JobHandler.Permission.vb) ----
             Case "LoadPermission", "HasPermission"
                 Return RunPermissionJob(name, p, caller)

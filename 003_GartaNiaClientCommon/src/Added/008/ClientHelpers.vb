@@ -59,7 +59,8 @@ Namespace Global.GartaNia.Client
 
         ''' <summary>
         ''' Reports an exception that the code caught and goes on after: it is logged for the
-        ''' server (when writeToLog) and traced; with showMessage the user sees it too.
+        ''' server (when writeToLog) and traced; with showMessage a developer running the client
+        ''' under the debugger sees it too (a debug exception is not the user's business).
         ''' </summary>
         Public Shared Sub ThrowDebugException(message As String, Optional writeToLog As Boolean = True, Optional showMessage As Boolean = False, Optional isTryCatched As Boolean = True)
             Trace.WriteLine(message, "GartaNia debug exception")
@@ -71,7 +72,7 @@ Namespace Global.GartaNia.Client
                     Trace.WriteLine(ex.ToString(), "GartaNia debug exception")
                 End Try
             End If
-            If showMessage Then
+            If showMessage AndAlso Debugger.IsAttached Then
                 Global.GartaNia.Client.Common.MyApplication.MsgBox(message, MsgBoxStyle.Exclamation)
             End If
         End Sub

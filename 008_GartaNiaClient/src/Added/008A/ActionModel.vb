@@ -229,7 +229,7 @@ Namespace ActionModel
     End Class
 
     ''' <summary>The task list jobs.</summary>
-    Public Class TaskListAction
+    Partial Public Class TaskListAction
         Inherits ActionBase
     End Class
 
@@ -239,7 +239,7 @@ Namespace ActionModel
     End Class
 
     ''' <summary>The letter mailing list jobs.</summary>
-    Public Class LetterMailingListAction
+    Partial Public Class LetterMailingListAction
         Inherits ActionBase
     End Class
 
@@ -254,12 +254,12 @@ Namespace ActionModel
     End Class
 
     ''' <summary>The agenda jobs.</summary>
-    Public Class AgendaAction
+    Partial Public Class AgendaAction
         Inherits ActionBase
     End Class
 
     ''' <summary>The digital post jobs.</summary>
-    Public Class DigitalPostAction
+    Partial Public Class DigitalPostAction
         Inherits ActionBase
     End Class
 
@@ -274,7 +274,7 @@ Namespace ActionModel
     End Class
 
     ''' <summary>The alert jobs.</summary>
-    Public Class AlertAction
+    Partial Public Class AlertAction
         Inherits ActionBase
     End Class
 

@@ -5,7 +5,7 @@ Namespace Menu.ContextMenu
     ''' Runs a job on the object id/nodeType: Execute hands it to the action of that kind of object
     ''' (document, file, file folder, task list, ...), as New Action(action).Execute does. The further
     ''' arguments the callers give (the tree type, the parent id and type, the explorer, who started
-    ''' the job, ...) are taken by their type.
+    ''' the job, ...) are taken by their type; a number after the parent id goes to the action's Value.
     ''' </summary>
     Public Class Runtime
         Private ReadOnly _Job As Fundamentals.Enums.Job
@@ -23,6 +23,11 @@ Namespace Menu.ContextMenu
 
         ''' <summary>The action that runs jobs on objects of the node type.</summary>
         Private Function CreateAction() As ActionModel.ActionBase
+            ' The task jobs run on a task (or make one on the node) whatever the node type.
+            Select Case _Job
+                Case Fundamentals.Enums.Job.AddTask, Fundamentals.Enums.Job.EditTask, Fundamentals.Enums.Job.Task_Edit
+                    Return New ActionModel.TaskListAction()
+            End Select
             Select Case _NodeType
                 Case Fundamentals.Enums.NodeType.Document : Return New ActionModel.DocumentAction()
                 Case Fundamentals.Enums.NodeType.File : Return New ActionModel.FileAction()
@@ -48,6 +53,9 @@ Namespace Menu.ContextMenu
                 ElseIf TypeOf argument Is Integer AndAlso Not parentIdTaken Then
                     action.ParentId = CInt(argument)
                     parentIdTaken = True
+                ElseIf TypeOf argument Is Integer AndAlso action.Value Is Nothing Then
+                    ' A further number (the task type of a new task ...).
+                    action.Value = argument
                 ElseIf TypeOf argument Is Fundamentals.Enums.NodeType AndAlso action.ParentType = Fundamentals.Enums.NodeType.None Then
                     action.ParentType = DirectCast(argument, Fundamentals.Enums.NodeType)
                 ElseIf TypeOf argument Is String AndAlso String.IsNullOrEmpty(action.Name) Then

@@ -1,0 +1,147 @@
+Imports System.IO
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports GartaNia.Fundamentals.Model
+
+' The client's other ribbon tabs (issue 20) behind the licence checks: each test starts the
+' application-server stand-in with a data file of its own, runs its job in the client's own process
+' (ExplorerTry.RunInOwnProcess: the module <Job>Try works the main window as demo), and checks what
+' the client printed and what the stand-in stored. Another user's part (second) goes through 009's
+' model from the test.
+Public Class TabsTests
+
+    <Fact>
+    Public Sub Tasks_ATaskOnADocumentAssignedToSecondIsInEachUsersListAndIsCompleted()
+        Dim port = ServerStandIn.FreePort()
+        Dim data = ServerStandIn.CopyData()
+        Dim server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("TabsTests.server.log"))
+        Try
+            Dim output = ExplorerTry.RunInOwnProcess(port, "Tasks")
+            Assert.Contains("without a subject: @General_TaskSubjectMustBeFilledIn", output)
+            Assert.Contains("tasks of demo: Check the figures (Balance sheet, assigned to 2)", output)
+            Assert.DoesNotContain("failed", output)
+            Dim secondsTasks = TabsTry.SignIn(port, "second", "second").Notification.LoadAllByType(Notification.Notification.NotificationType.TaskNotification,
+                Notification.Notification.FilterType.AssignedToMe, 0, 0)
+            Dim task = CType(Assert.Single(secondsTasks), Notification.TaskNotification)
+            Assert.Equal("Check the figures", task.Subject)
+            Assert.Equal(Notification.Notification.StatusType.Completed, task.Status)
+            Assert.Equal(1002, task.ReferenceId)
+        Finally
+            If Not server.HasExited Then server.Kill()
+        End Try
+    End Sub
+End Class
+
+''' <summary>What the tries of the other tabs share: members by name, the forms a job opens.</summary>
+Public Module TabsTry
+
+    Private ReadOnly Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
+
+    ''' <summary>A field or property of target by name (private ones too).</summary>
+    Public Function Member(target As Object, name As String) As Object
+        Dim type = target.GetType()
+        While type IsNot Nothing
+            Dim field = type.GetField(name, Flags Or BindingFlags.DeclaredOnly)
+            If field IsNot Nothing Then Return field.GetValue(target)
+            Dim prop = type.GetProperty(name, Flags Or BindingFlags.DeclaredOnly)
+            If prop IsNot Nothing Then Return prop.GetValue(target)
+            type = type.BaseType
+        End While
+        Throw New MissingMemberException(target.GetType().Name, name)
+    End Function
+
+    ''' <summary>Calls the method name of target (private ones too) with args.</summary>
+    Public Function CallMember(target As Object, name As String, ParamArray args As Object()) As Object
+        Return target.GetType().GetMethods(Flags).First(Function(m) m.Name = name AndAlso m.GetParameters().Length = args.Length).Invoke(target, args)
+    End Function
+
+    ''' <summary>Runs work on the UI thread of form and waits for it.</summary>
+    Public Function OnUi(Of T)(form As Form, work As Func(Of T)) As T
+        Return CType(form.Invoke(work), T)
+    End Function
+
+    Public Sub OnUi(form As Form, work As Action)
+        form.Invoke(work)
+    End Sub
+
+    ''' <summary>
+    ''' The object form (a DocumentBaseHost) that the job opened modally, once shown, and its inner
+    ''' control.
+    ''' </summary>
+    Public Function WaitForObjectForm(ByRef host As Form) As Control
+        host = ExplorerTry.WaitForForm("DocumentBaseHost")
+        Dim shown = host
+        Return OnUi(host, Function() CType(Member(shown, "InnerControl"), Control))
+    End Function
+
+    ''' <summary>Clicks the button of control (its only one, or the one with text).</summary>
+    Public Sub ClickButton(control As Control, Optional text As String = Nothing)
+        OnUi(control.FindForm(), Sub() control.Controls.OfType(Of Button)().First(Function(b) text Is Nothing OrElse b.Text = text).PerformClick())
+    End Sub
+
+    ''' <summary>The main window's OU tree with the file under the finance department selected.</summary>
+    Public Function SelectAnnualAccounts(explorer As Form) As DevComponents.AdvTree.AdvTree
+        Dim tree = CType(Member(explorer, "OUTree"), DevComponents.AdvTree.AdvTree)
+        Dim root = OnUi(explorer, Function() tree.Nodes(0))
+        Dim finance = ExplorerTry.ShowChildren(explorer, root, "Finance")
+        Dim file = ExplorerTry.ShowChildren(explorer, finance, "2026-0002 Annual accounts")
+        OnUi(explorer, Sub() tree.SelectedNode = file)
+        Threading.Thread.Sleep(3000)
+        Return tree
+    End Function
+
+    ''' <summary>A web-service provider signed in as account against the stand-in on port.</summary>
+    Public Function SignIn(port As Integer, account As String, password As String) As Providers.WebService.Provider
+        Dim url = "http://127.0.0.1:" & port
+        Global.GartaNia.ApplicationContext.CreateWebServerApplicationContext(url, url)
+        Dim anonymous = Providers.WebService.Provider.Create(Session.WebServiceSession.Create())
+        Dim user = Users.User.LoadByPassword(anonymous, account, password, "")
+        Return Providers.WebService.Provider.Create(Session.WebServiceSession.Create(), user, account, password)
+    End Function
+End Module
+
+''' <summary>
+''' Tasks: demo makes a task on the document Balance sheet with the add-task button of a task type,
+''' first without a subject (the form's own message), then assigned to second; the Tasks tab lists
+''' it; demo opens it from the list and completes it.
+''' </summary>
+Public Module TasksTry
+    Public Sub Run(explorer As Form)
+        SelectAnnualAccounts(explorer)
+        Dim grid = Member(explorer, "OUTreeExplorer")
+        OnUi(explorer, Sub()
+                           grid.SelectItem(1002, Global.GartaNia.Fundamentals.Enums.NodeType.Document)
+                           grid.FocusGrid()
+                       End Sub)
+        Threading.Thread.Sleep(1000)
+        Console.WriteLine("selected: " & OnUi(explorer, Function() CStr(Member(explorer, "OUItem").ItemName)))
+        ' The button of a task type that RefreshTaskTypeButtons makes for AddTaskClick.
+        Dim provider = Global.GartaNia.Client.Common.MyApplication.Provider
+        Dim review = Notification.TaskType.LoadAll(provider).First(Function(t) t.Name = "Review")
+        Dim button As New DevComponents.DotNetBar.ButtonItem With {.Tag = review, .Text = review.Name}
+        explorer.BeginInvoke(New MethodInvoker(Sub() CallMember(explorer, "AddTaskClick", button, EventArgs.Empty)))
+        Dim host As Form = Nothing
+        Dim field = WaitForObjectForm(host)
+        ClickButton(field)
+        Console.WriteLine("without a subject: " & OnUi(host, Function() CType(Member(field, "DocumentBaseErrorProvider"), ErrorProvider).GetError(CType(Member(field, "_SubjectBox"), Control))))
+        OnUi(host, Sub()
+                       CType(Member(field, "_SubjectBox"), TextBox).Text = "Check the figures"
+                       Dim assignedTo = CType(Member(field, "_AssignedToBox"), ComboBox)
+                       assignedTo.SelectedItem = assignedTo.Items.OfType(Of Users.User)().First(Function(u) u.Account = "second")
+                   End Sub)
+        ClickButton(field)
+        Threading.Thread.Sleep(2000)
+
+        ' The Tasks tab lists demo's tasks; a double-click opens one, and demo completes it.
+        OnUi(explorer, Sub() CType(Member(explorer, "TaskButtonItem"), DevComponents.DotNetBar.BaseItem).RaiseClick())
+        Threading.Thread.Sleep(2000)
+        Dim folder = Member(Member(explorer, "NotificationExplorer"), "NotificationFolderExplorer")
+        Dim tasks = OnUi(explorer, Function() CType(Member(folder, "Items"), IEnumerable).Cast(Of Notification.TaskNotification)().ToList())
+        Console.WriteLine("tasks of demo: " & String.Join(", ", tasks.Select(Function(t) $"{t.Subject} ({t.ReferenceTitle}, assigned to {t.AssignedToId})")))
+        explorer.BeginInvoke(New MethodInvoker(Sub() CallMember(explorer, "NotificationExplorer_GridDoubleClick", Member(explorer, "NotificationExplorer"), tasks.First())))
+        field = WaitForObjectForm(host)
+        OnUi(host, Sub() CType(Member(field, "_StatusBox"), ComboBox).SelectedItem = Notification.Notification.StatusType.Completed)
+        ClickButton(field)
+        Threading.Thread.Sleep(2000)
+    End Sub
+End Module
