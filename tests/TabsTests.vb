@@ -30,6 +30,24 @@ Public Class TabsTests
             If Not server.HasExited Then server.Kill()
         End Try
     End Sub
+    <Fact>
+    Public Sub Alerts_AnAlertSetOnADocumentFiresForItsUserAfterSecondChangesItAndIsCompleted()
+        Dim port = ServerStandIn.FreePort()
+        Dim data = ServerStandIn.CopyData()
+        Dim server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("TabsTests.server.log"))
+        Try
+            Dim output = ExplorerTry.RunInOwnProcess(port, "Alerts")
+            Assert.Contains("new alerts of second: 0", output)
+            Assert.Contains("alerts mark: 1", output)
+            Assert.Contains("new alerts: Balance sheet: Task ""Sign the balance sheet"" added by Second User", output)
+            Assert.Contains("active alerts after it is executed: 0", output)
+            Assert.DoesNotContain("failed", output)
+            Dim stored = XDocument.Load(data).Root.Element("records").Elements("AlertNotification").Single()
+            Assert.NotNull(stored.Attribute("completed"))
+        Finally
+            If Not server.HasExited Then server.Kill()
+        End Try
+    End Sub
 End Class
 
 ''' <summary>What the tries of the other tabs share: members by name, the forms a job opens.</summary>
@@ -90,13 +108,16 @@ Public Module TabsTry
         Return tree
     End Function
 
-    ''' <summary>A web-service provider signed in as account against the stand-in on port.</summary>
+    ''' <summary>
+    ''' A web-service provider signed in as account (in one session) against the stand-in on port, or
+    ''' in the client's process against the client's server.
+    ''' </summary>
     Public Function SignIn(port As Integer, account As String, password As String) As Providers.WebService.Provider
         Dim url = "http://127.0.0.1:" & port
-        Global.GartaNia.ApplicationContext.CreateWebServerApplicationContext(url, url)
-        Dim anonymous = Providers.WebService.Provider.Create(Session.WebServiceSession.Create())
-        Dim user = Users.User.LoadByPassword(anonymous, account, password, "")
-        Return Providers.WebService.Provider.Create(Session.WebServiceSession.Create(), user, account, password)
+        If Global.GartaNia.ApplicationContext.CurrentWebServer Is Nothing Then Global.GartaNia.ApplicationContext.CreateWebServerApplicationContext(url, url)
+        Dim oneSession = Session.WebServiceSession.Create()
+        Dim user = Users.User.LoadByPassword(Providers.WebService.Provider.Create(oneSession), account, password, "")
+        Return Providers.WebService.Provider.Create(oneSession, user, account, password)
     End Function
 End Module
 
@@ -143,5 +164,50 @@ Public Module TasksTry
         OnUi(host, Sub() CType(Member(field, "_StatusBox"), ComboBox).SelectedItem = Notification.Notification.StatusType.Completed)
         ClickButton(field)
         Threading.Thread.Sleep(2000)
+    End Sub
+End Module
+
+''' <summary>
+''' Alerts: demo sets an alert on the document Balance sheet, second adds a task to it; demo's main
+''' window marks the new alert on the Tasks button, lists it in the bell's pop-up, and executes it
+''' (AlertAction), which completes it.
+''' </summary>
+Public Module AlertsTry
+    Public Sub Run(explorer As Form)
+        ' demo sets an alert on the document Balance sheet; second adds a task to it.
+        Dim provider = Global.GartaNia.Client.Common.MyApplication.Provider
+        Dim alertOnDocument = Subscription.Subscription.Create(provider, 1002, Global.GartaNia.Fundamentals.Enums.TableId.Document)
+        alertOnDocument.DocumentManagement = True
+        alertOnDocument.Save()
+        ' The client lends demo's credentials to every call of its process; second's lends its own meanwhile.
+        Dim second = SignIn(0, "second", "second")
+        Dim lent = Global.GartaNia.Fundamentals.Model.Provider.SharedOnlineProvider
+        Global.GartaNia.Fundamentals.Model.Provider.SharedOnlineProvider = second
+        Try
+            Dim task = CType(Notification.Notification.Create(second, Notification.Notification.NotificationType.TaskNotification), Notification.TaskNotification)
+            task.Subject = "Sign the balance sheet"
+            task.ReferenceTableId = Global.GartaNia.Fundamentals.Enums.TableId.Document
+            task.ReferenceId = 1002
+            task.Save()
+            Console.WriteLine("new alerts of second: " & Alert.Alert.GetNewAlertsCount(second))
+        Finally
+            Global.GartaNia.Fundamentals.Model.Provider.SharedOnlineProvider = lent
+        End Try
+
+        OnUi(explorer, Sub() CallMember(explorer, "ReloadAndUpdateAlertsInfo"))
+        Console.WriteLine("alerts mark: " & OnUi(explorer, Function() CType(Member(explorer, "TaskButtonItem"), DevComponents.DotNetBar.ButtonItem).NotificationMarkText))
+        ' The bell's pop-up lists the new alerts.
+        Dim bell = CType(Member(explorer, "AlertNotificationsButtonItem"), DevComponents.DotNetBar.ButtonItem)
+        Console.WriteLine("new alerts: " & OnUi(explorer, Function()
+                                                              bell.Popup(New Drawing.Point(0, 0))
+                                                              Dim shown = ExplorerTry.Texts(CType(Member(explorer, "AlertNotificationContainer"), Control))
+                                                              bell.ClosePopup()
+                                                              Return shown
+                                                          End Function))
+        Dim fired = Alert.Alert.LoadActive(provider, False, False).Single()
+        Dim execute As New Global.GartaNia.Client.ActionModel.AlertAction With {
+            .Job = Global.GartaNia.Fundamentals.Enums.Job.AlertExecute_10659005, .Id = fired.AlertId, .Type = Global.GartaNia.Fundamentals.Enums.NodeType.Alert}
+        OnUi(explorer, Sub() Call New Global.GartaNia.Client.ActionModel.Action(execute).Execute())
+        Console.WriteLine("active alerts after it is executed: " & Alert.Alert.LoadActive(provider, False, False).Count)
     End Sub
 End Module

@@ -270,7 +270,8 @@ Partial Public Class JobHandler
                     New XAttribute("userId", alertUser), New XAttribute("eventNodeType", nodeType), New XAttribute("eventRecordId", recordId),
                     New XAttribute("eventType", ALERT_EVENT_NOTIFICATION), New XAttribute("eventUserId", changedById),
                     New XAttribute("occurred", DateTime.UtcNow.ToString("u")), New XAttribute("pinned", "false"), New XAttribute("deskTopAlert", "true"),
-                    New XAttribute("mobileAlert", "false"), New XAttribute("isRead", "0"), New XAttribute("isDesktop", "1"),
+                    New XAttribute("mobileAlert", "false"), New XAttribute("isFromConversationControl", "false"), New XAttribute("reactivateAlert", "false"),
+                    New XAttribute("firstChildAlertId", "0"), New XAttribute("childItemsCount", "0"), New XAttribute("isRead", "0"), New XAttribute("isDesktop", "1"),
                     New XAttribute("customData", New XElement("object", message).ToString(SaveOptions.DisableFormatting))), "AlertNotification", "alertId")
             Next
         Next

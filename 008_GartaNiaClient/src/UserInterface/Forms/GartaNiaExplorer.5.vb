@@ -49,6 +49,8 @@ Partial Public Class GartaNiaExplorer
     End Sub
 
     Private Sub ShowHideAlertMarkInTaskbar(ByVal alertsCount As Integer)
+        ' The ribbon's mark (the Task tab and button) goes with the taskbar's, on the form's thread.
+        ShowHideAlertMarkInRibbon(alertsCount)
         Try
             ' On platforms without taskbar support, nothing happens and the overlay is neither set
             ' nor cleared.
