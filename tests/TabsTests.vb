@@ -30,6 +30,7 @@ Public Class TabsTests
             If Not server.HasExited Then server.Kill()
         End Try
     End Sub
+
     <Fact>
     Public Sub Alerts_AnAlertSetOnADocumentFiresForItsUserAfterSecondChangesItAndIsCompleted()
         Dim port = ServerStandIn.FreePort()
@@ -44,6 +45,24 @@ Public Class TabsTests
             Assert.DoesNotContain("failed", output)
             Dim stored = XDocument.Load(data).Root.Element("records").Elements("AlertNotification").Single()
             Assert.NotNull(stored.Attribute("completed"))
+        Finally
+            If Not server.HasExited Then server.Kill()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Agenda_ACommitteeItsMeetingAndAnItemWithAnAttachedDocument()
+        Dim port = ServerStandIn.FreePort()
+        Dim data = ServerStandIn.CopyData()
+        Dim server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("TabsTests.server.log"))
+        Try
+            Dim output = ExplorerTry.RunInOwnProcess(port, "Agenda")
+            Assert.Contains("committees: Finance committee", output)
+            Assert.Contains("meeting without a date: @General_FieldIsMandatory", output)
+            Assert.Contains("meetings of Finance committee: Board meeting", output)
+            Assert.Contains("items of Board meeting: Approval of the accounts", output)
+            Assert.Contains("attached to Approval of the accounts: Balance sheet (xlsx)", output)
+            Assert.DoesNotContain("failed", output)
         Finally
             If Not server.HasExited Then server.Kill()
         End Try
@@ -210,4 +229,74 @@ Public Module AlertsTry
         OnUi(explorer, Sub() Call New Global.GartaNia.Client.ActionModel.Action(execute).Execute())
         Console.WriteLine("active alerts after it is executed: " & Alert.Alert.LoadActive(provider, False, False).Count)
     End Sub
+End Module
+
+''' <summary>
+''' Agenda: demo makes a committee in the agenda tree, a meeting of it (first without a date: the
+''' form's own message), and an agenda item of the meeting with the document Balance sheet attached.
+''' </summary>
+Public Module AgendaTry
+    Public Sub Run(explorer As Form)
+        OnUi(explorer, Sub() CType(Member(explorer, "AgendaButtonItem"), DevComponents.DotNetBar.BaseItem).RaiseClick())
+        Dim tree = CType(Member(explorer, "AgendaTree"), DevComponents.AdvTree.AdvTree)
+        Dim root = OnUi(explorer, Function() tree.Nodes(0))
+        OnUi(explorer, Sub() tree.SelectedNode = root)
+        Dim host As Form = Nothing
+        Dim field = StartJob(explorer, "AgendaCommitteeAddGartaNiaRibbonButton", host)
+        OnUi(host, Sub() CType(Member(field, "_NameBox"), TextBox).Text = "Finance committee")
+        ClickButton(field)
+        Threading.Thread.Sleep(1000)
+        Dim committee = ExplorerTry.ShowChildren(explorer, root, "Finance committee")
+        Console.WriteLine("committees: " & committee.Text)
+
+        OnUi(explorer, Sub() tree.SelectedNode = committee)
+        field = StartJob(explorer, "AgendaMeetingCreateButtonItem", host)
+        OnUi(host, Sub() CType(Member(field, "_TitleBox"), TextBox).Text = "Board meeting")
+        ClickButton(field)
+        Console.WriteLine("meeting without a date: " & OnUi(host, Function() CType(Member(field, "DocumentBaseErrorProvider"), ErrorProvider).GetError(CType(Member(field, "_StartPicker"), Control))))
+        OnUi(host, Sub()
+                       Dim start = CType(Member(field, "_StartPicker"), DateTimePicker)
+                       start.Value = New Date(2027, 1, 14, 10, 0, 0)
+                       start.Checked = True
+                   End Sub)
+        ClickButton(field)
+        Threading.Thread.Sleep(1000)
+        Dim agendaExplorer = Member(explorer, "AgendaExplorer")
+        Console.WriteLine("meetings of Finance committee: " & OnUi(explorer, Function() String.Join(", ", CType(Member(Member(agendaExplorer, "_Meetings"), "Items"), IEnumerable).Cast(Of Agenda.AgendaMeeting)().Select(Function(m) m.Title))))
+
+        Dim meeting = ExplorerTry.ShowChildren(explorer, committee, "Board meeting")
+        OnUi(explorer, Sub() tree.SelectedNode = meeting)
+        field = StartJob(explorer, "AgendaItemCreateButtonItem", host)
+        OnUi(host, Sub() CType(Member(field, "_TitleBox"), TextBox).Text = "Approval of the accounts")
+        ' Attach: the document is chosen in the tree of the picker.
+        host.BeginInvoke(New MethodInvoker(Sub() CType(Member(field, "_AttachButton"), Button).PerformClick()))
+        Dim picker = ExplorerTry.WaitForForm("NodeSelectForm")
+        Threading.Thread.Sleep(1000)
+        OnUi(picker, Sub()
+                         Dim nodes = CType(Member(picker, "TreeControl"), TreeView).Nodes
+                         Dim node As TreeNode = Nothing
+                         For Each name In {"Example Ltd", "Finance", "2026-0002 Annual accounts", "Balance sheet"}
+                             node = nodes.Cast(Of TreeNode)().First(Function(n) n.Text = name)
+                             node.Expand()
+                             nodes = node.Nodes
+                         Next
+                         CType(Member(picker, "TreeControl"), TreeView).SelectedNode = node
+                         CType(Member(picker, "OKButton"), Button).PerformClick()
+                     End Sub)
+        Threading.Thread.Sleep(1000)
+        ClickButton(field, Global.GartaNia.Client.Label.GetLabel("@General_Save"))
+        Threading.Thread.Sleep(2000)
+        Dim items = Member(agendaExplorer, "AgendaItemsExplorer")
+        Console.WriteLine("items of Board meeting: " & OnUi(explorer, Function() String.Join(", ", Enumerable.Range(0, CInt(items.RowsCount)).Select(Function(i) CStr(items.GetOuItemByRowIndex(i).ItemName)))))
+        Dim provider = Global.GartaNia.Client.Common.MyApplication.Provider
+        Dim itemNode = Nodes.NodeBase.LoadTreeLevel(provider, meeting.Tag.Id, Global.GartaNia.Fundamentals.Enums.NodeType.AgendaMeeting, Global.GartaNia.Fundamentals.Enums.NodeType.Unknown, Global.GartaNia.Fundamentals.Enums.TreeType.AgendaTree, showDocuments:=True).Single()
+        Dim attached = Agenda.AgendaAttachment.LoadByAgendaItemId(provider, CType(itemNode, Nodes.Document).AgendaItemId)
+        Console.WriteLine("attached to " & itemNode.Name & ": " & String.Join(", ", attached.Select(Function(a) $"{a.DocumentTitle} ({a.Extension})")))
+    End Sub
+
+    ''' <summary>Clicks the ribbon button of explorer (its job opens a modal form); the form's inner control.</summary>
+    Private Function StartJob(explorer As Form, button As String, ByRef host As Form) As Control
+        explorer.BeginInvoke(New MethodInvoker(Sub() CType(Member(explorer, button), DevComponents.DotNetBar.BaseItem).RaiseClick()))
+        Return WaitForObjectForm(host)
+    End Function
 End Module

@@ -11,6 +11,9 @@ Partial Public Class JobHandler
     Private Const NODETYPE_FILE As Integer = 3
     Private Const TASK_STATUS_COMPLETED As Integer = 2
     Private Const ALERT_EVENT_NOTIFICATION As Integer = 5
+    Private Const NODETYPE_AGENDA_MEETING As Integer = 79
+    Private Const NODETYPE_AGENDA_COMMITTEE As Integer = 91
+    Private Const MEETING_ENDED As Integer = 4
 
     ' Notification.FilterType, a flag each.
     Private Const FILTER_ALL As Integer = 1
@@ -66,6 +69,15 @@ Partial Public Class JobHandler
                 If found Is Nothing Then Return String.Empty
                 Return ObjectAnswer(New XElement("UserInformation", New XAttribute("displayName", Attr(found, "userName")),
                     found.Attributes().Where(Function(a) {"userId", "account", "domain", "initials", "firstName", "lastName", "description", "title", "department", "company", "managerId", "office", "userType", "hasPassword", "language", "isDefinedBySetting"}.Contains(a.Name.LocalName))))
+            Case "Group_LoadGroupsByUserIdWithParents"
+                ' The user's groups (GroupMember records) and the groups above them (GroupRelation): the agenda asks them for a meeting's jobs.
+                Dim groupIds As New HashSet(Of String)(_Data.Records("GroupMember").Where(Function(m) Attr(m, "userId") = P_(p, "userId")).Select(Function(m) Attr(m, "groupId")))
+                Dim added As Boolean = True
+                While added
+                    Dim parents = _Data.Records("GroupRelation").Where(Function(r) groupIds.Contains(Attr(r, "childId"))).Select(Function(r) Attr(r, "parentId")).ToList()
+                    added = parents.Aggregate(False, Function(any, parentId) groupIds.Add(parentId) OrElse any)
+                End While
+                Return ListAnswer(_Data.Records("Group").Where(Function(g) groupIds.Contains(Attr(g, "groupId"))))
             Case "TaskType_LoadById"
                 Return ObjectAnswer(_Data.FindRecord("TaskType", "taskTypeId", P_(p, "taskTypeId")))
 
@@ -116,6 +128,36 @@ Partial Public Class JobHandler
                     _Data.Save()
                 End If
                 Return String.Empty
+
+            ' ---- the agenda: committees and their meetings (tree nodes too), agenda items (documents of a meeting) and their attachments ----
+            Case "Agenda_CommitteeSave"
+                Return SaveCommittee(FirstObject(P_(p, "committee"))).ToString()
+            Case "Agenda_CommitteeLoadById"
+                Return ObjectAnswer(_Data.FindRecord("Committee", "id", P_(p, "id")))
+            Case "Agenda_MeetingSave"
+                Return SaveMeeting(FirstObject(P_(p, "meeting")), userId).ToString()
+            Case "Agenda_MeetingLoadById"
+                Return ObjectAnswer(_Data.FindRecord("AgendaMeeting", "agendaMeetingId", P_(p, "meetingId")))
+            Case "Agenda_Meeting_LoadByCommitteeId", "Agenda_MeetingLoadUpcoming", "Agenda_MeetingLoadCompleted"
+                ' Upcoming: not ended yet; completed: ended (MeetingEnded and later).
+                Return ListAnswer(_Data.Records("AgendaMeeting").Where(Function(m) Attr(m, "agendaCommitteeId") = P_(p, "committeeId") AndAlso
+                    (name = "Agenda_Meeting_LoadByCommitteeId" OrElse (name = "Agenda_MeetingLoadCompleted") = (CInt(If(Attr(m, "status") = "", "0", Attr(m, "status"))) >= MEETING_ENDED))).
+                    OrderBy(Function(m) Attr(m, "start")))
+            Case "Agenda_CommitteeMemberLoadByCommitteeId"
+                Return ListAnswer(_Data.Records("CommitteeMember").Where(Function(m) Attr(m, "committeeId") = P_(p, "committeeId")))
+            Case "AgendaItem_Save"
+                Return SaveAgendaItem(FirstObject(P_(p, "agendaItem"))).ToString()
+            Case "AgendaItem_LoadById"
+                Return ObjectAnswer(_Data.FindRecord("AgendaItem", "agendaItemId", P_(p, "agendaItemId")))
+            Case "GartaNia_Fundamentals_Provider_AgendaAttachment_Save"
+                Dim attachment As XElement = FirstObject(P_(p, "agendaAttachment"))
+                Dim document As XElement = ReferencedRecord(TABLE_DOCUMENT.ToString(), Attr(attachment, "documentId"))
+                If document IsNot Nothing Then attachment.SetAttributeValue("extension", Attr(document, "extension"))
+                Return SaveRecord(attachment, "AgendaAttachment", "agendaAttachmentId").ToString()
+            Case "GartaNia_Fundamentals_Provider_AgendaAttachment_LoadById"
+                Return ObjectAnswer(_Data.FindRecord("AgendaAttachment", "agendaAttachmentId", P_(p, "agendaAttachmentId")))
+            Case "GartaNia_Fundamentals_Provider_AgendaAttachment_LoadByAgendaItemId"
+                Return ListAnswer(_Data.Records("AgendaAttachment").Where(Function(a) Attr(a, "agendaItemId") = P_(p, "agendaItemId")).OrderBy(Function(a) CInt(If(Attr(a, "sorting") = "", "0", Attr(a, "sorting")))))
         End Select
         Return Nothing
     End Function
@@ -229,6 +271,72 @@ Partial Public Class JobHandler
         _Data.AddRecord(record)
         Return id
     End Function
+
+#End Region
+
+#Region " Agenda "
+
+    ''' <summary>
+    ''' Stores the committee and shows it in the agenda tree under the node it was made in.
+    ''' </summary>
+    Private Function SaveCommittee(ByVal committee As XElement) As Integer
+        Dim id As Integer = SaveRecord(committee, "Committee", "id")
+        SetTreeNode("AgendaCommitteeNode", id, NODETYPE_AGENDA_COMMITTEE, Attr(committee, "name"), Attr(committee, "parentId"), Attr(committee, "parentType"),
+                    New XAttribute("hasContent", "0"))
+        Return id
+    End Function
+
+    ''' <summary>
+    ''' Stores the meeting (a new one with its creator and creation time) and shows it in the
+    ''' agenda tree under its committee.
+    ''' </summary>
+    Private Function SaveMeeting(ByVal meeting As XElement, ByVal userId As Integer) As Integer
+        If Attr(meeting, "agendaMeetingId") = "" OrElse Attr(meeting, "agendaMeetingId") = "0" Then
+            meeting.SetAttributeValue("created", DateTime.UtcNow.ToString("u"))
+            meeting.SetAttributeValue("createdBy", userId)
+        End If
+        Dim id As Integer = SaveRecord(meeting, "AgendaMeeting", "agendaMeetingId")
+        SetTreeNode("AgendaMeetingNode", id, NODETYPE_AGENDA_MEETING, Attr(meeting, "title"), Attr(meeting, "agendaCommitteeId"), NODETYPE_AGENDA_COMMITTEE.ToString(),
+                    New XAttribute("agendaCommitteeId", Attr(meeting, "agendaCommitteeId")), New XAttribute("location", Attr(meeting, "location")),
+                    New XAttribute("start", Attr(meeting, "start")), New XAttribute("end", Attr(meeting, "end")), New XAttribute("ended", If(Attr(meeting, "ended") = "", Attr(meeting, "end"), Attr(meeting, "ended"))),
+                    New XAttribute("info", Attr(meeting, "info")), New XAttribute("responsible", Attr(meeting, "responsible")), New XAttribute("status", Attr(meeting, "status")),
+                    New XAttribute("createdBy", Attr(meeting, "createdBy")), New XAttribute("created", Attr(meeting, "created")))
+        Return id
+    End Function
+
+    ''' <summary>
+    ''' Stores the agenda item; a new one gets its document (made empty, to be written later)
+    ''' under its meeting: the agenda item the explorer lists.
+    ''' </summary>
+    Private Function SaveAgendaItem(ByVal item As XElement) As Integer
+        Dim isNew As Boolean = Attr(item, "agendaItemId") = "" OrElse Attr(item, "agendaItemId") = "0"
+        If isNew Then item.SetAttributeValue("documentId", NextId(_Data.Nodes.Where(Function(n) Attr(n, "nodeType") = NODETYPE_DOCUMENT.ToString()), "id"))
+        Dim id As Integer = SaveRecord(item, "AgendaItem", "agendaItemId")
+        If isNew Then
+            _Data.AddNode(New XElement("Document", New XAttribute("id", Attr(item, "documentId")), New XAttribute("name", Attr(item, "title")),
+                New XAttribute("parent", Attr(item, "meetingId")), New XAttribute("parentNodeType", NODETYPE_AGENDA_MEETING), New XAttribute("nodeType", NODETYPE_DOCUMENT),
+                New XAttribute("checkedoutto", "0"), New XAttribute("extension", "docx"), New XAttribute("isshortcut", "0"), New XAttribute("published", "0"),
+                New XAttribute("documentTypeId", "1"), New XAttribute("FileID", "0"), New XAttribute("fileSize", "0"), New XAttribute("isOffline", "0"),
+                New XAttribute("offlineState", "0"), New XAttribute("majorVersion", "0"), New XAttribute("minorVersion", "1"), New XAttribute("agendaItemId", id)))
+        End If
+        Return id
+    End Function
+
+    ''' <summary>
+    ''' The tree node (element name, id and node type) with the given name and parent: added, or
+    ''' the stored one changed.
+    ''' </summary>
+    Private Sub SetTreeNode(ByVal elementName As String, ByVal id As Integer, ByVal nodeType As Integer, ByVal nodeName As String, ByVal parent As String, ByVal parentNodeType As String, ByVal ParamArray more As XAttribute())
+        Dim node As New XElement(elementName, New XAttribute("id", id), New XAttribute("name", nodeName), New XAttribute("parent", parent),
+                                 New XAttribute("parentNodeType", parentNodeType), New XAttribute("nodeType", nodeType), more)
+        Dim stored As XElement = _Data.Nodes.FirstOrDefault(Function(n) Attr(n, "id") = id.ToString() AndAlso Attr(n, "nodeType") = nodeType.ToString())
+        If stored Is Nothing Then
+            _Data.AddNode(node)
+        Else
+            stored.ReplaceWith(node)
+            _Data.Save()
+        End If
+    End Sub
 
 #End Region
 

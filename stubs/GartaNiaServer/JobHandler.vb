@@ -193,9 +193,12 @@ Partial Public Class JobHandler
 
             ' ---- the other tabs: tasks, alerts and subscriptions, agenda, journal, digital post, mail lists, publishing (JobHandler.Tabs.vb) ----
             Case "LoadAllNotificationsByType", "LoadAllNotificationsByTypeAndUser", "LoadAllNotificationsByList", "LoadNotificationById", "SaveNotification",
-                 "DeleteNotification", "MoveTask", "TaskList_LoadById", "TaskList_Save", "TaskType_LoadById", "UserInformation_LoadById",
+                 "DeleteNotification", "MoveTask", "TaskList_LoadById", "TaskList_Save", "TaskType_LoadById", "UserInformation_LoadById", "Group_LoadGroupsByUserIdWithParents",
                  "JobSubscriptionSave", "JobSubscriptionLoadByObject", "JobSubscriptionGetAllByObject", "JobSubscriptionDelete",
-                 "Alert_LoadActive", "Alert_LoadNew", "AlertLoadActiveDesktopAlerts", "Alert_LoadCompleted", "Alert_LoadById", "Alert_Save", "Alert_Complete", "Alert_Delete"
+                 "Alert_LoadActive", "Alert_LoadNew", "AlertLoadActiveDesktopAlerts", "Alert_LoadCompleted", "Alert_LoadById", "Alert_Save", "Alert_Complete", "Alert_Delete",
+                 "Agenda_CommitteeSave", "Agenda_CommitteeLoadById", "Agenda_MeetingSave", "Agenda_MeetingLoadById", "Agenda_Meeting_LoadByCommitteeId",
+                 "Agenda_MeetingLoadUpcoming", "Agenda_MeetingLoadCompleted", "Agenda_CommitteeMemberLoadByCommitteeId", "AgendaItem_Save", "AgendaItem_LoadById", "GartaNia_Fundamentals_Provider_AgendaAttachment_Save",
+                 "GartaNia_Fundamentals_Provider_AgendaAttachment_LoadById", "GartaNia_Fundamentals_Provider_AgendaAttachment_LoadByAgendaItemId"
                 Return RunTabsJob(name, p, caller)
 
             ' ---- what the user may do on a record (JobHandler.Permission.vb) ----

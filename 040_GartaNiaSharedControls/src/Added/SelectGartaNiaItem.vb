@@ -34,7 +34,7 @@ Namespace Global.GartaNia.Client.Forms.TreeOrganization
         Private Function LoadLevel(parentId As Integer, parentType As Fundamentals.Enums.NodeType) As Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.Nodes.NodeBase)
             Return Fundamentals.Model.Nodes.NodeBase.LoadTreeLevel(Global.GartaNia.SharedControls.My.Application.Provider, parentId, parentType, parentType, TreeType,
                 Fundamentals.Model.HierachyItems.Organization.OrganizationItem.FileViewId, 0, Fundamentals.Enums.NodeType.None, False, "", -2, 0,
-                Fundamentals.Enums.NodeType.None, 0, True, True, False, False, False, False, False, "")
+                Fundamentals.Enums.NodeType.None, 0, True, True, False, _AllowedTypes.Contains(Fundamentals.Enums.NodeType.Document), False, False, False, "")
         End Function
 
         ''' <summary>Documents are shown only when a document can be chosen.</summary>

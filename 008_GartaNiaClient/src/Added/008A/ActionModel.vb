@@ -112,9 +112,11 @@ Namespace ActionModel
 
         ''' <summary>
         ''' Edits the properties of the document Id (DocumentShowDetail and the edit jobs) or shows
-        ''' them read only (the view jobs); other jobs are not document form jobs.
+        ''' them read only (the view jobs); other jobs are not document form jobs. A new agenda
+        ''' item (a document of a meeting) is the agenda's job.
         ''' </summary>
         Protected Overrides Function ExecuteJob() As DialogResult
+            If Job = Fundamentals.Enums.Job.AddToDictionaryDualNode Then Return AgendaAction.NewAgendaItem(Me)
             Dim document As Fundamentals.Model.Document = If(Me.Document, Fundamentals.Model.Document.LoadById(Common.MyApplication.Provider, Id))
             If SkipPermissionCheck = False AndAlso CanViewDocument(document) <> ReasonForbiddenShow.None Then Return DialogResult.Cancel
             Dim canEdit As Boolean = CommonFunctions.DocumentPermission(Id).HasPermission(Fundamentals.Enums.Function.Document_EditProperties)

@@ -58,7 +58,7 @@ Namespace UserInterface
                 _Meetings.Visible = False
                 AgendaItemsExplorer.Visible = True
                 AgendaItemsExplorer.Node = _AgendaTree?.SelectedNodeBase
-                AgendaItemsExplorer.RefreshGrid(keepSelection:=True)
+                AgendaItemsExplorer.RefreshGrid(forceReload:=True, keepSelection:=True)
             End If
             RaiseEvent SelectionChanged(Me, EventArgs.Empty)
         End Sub
@@ -223,12 +223,17 @@ Namespace UserInterface.Agenda
             If provider Is Nothing Then Return
             Dim selectedId As Integer = If(SelectedItem Is Nothing, 0, SelectedItem.AgendaMeetingId)
             If CommitteeId > 0 Then
-                SetItems(Fundamentals.Model.Agenda.AgendaMeeting.LoadCompleted(provider, CommitteeId))
+                SetItems(LoadMeetings(provider, CommitteeId))
             Else
                 SetItems(Nothing)
             End If
             If selectedId > 0 Then SelectWhere(Function(m) m.AgendaMeetingId = selectedId)
         End Sub
+
+        ''' <summary>The meetings listed for the committee: those held (the published agendas).</summary>
+        Protected Overridable Function LoadMeetings(provider As Fundamentals.Model.Provider, committeeId As Integer) As IEnumerable(Of Fundamentals.Model.Agenda.AgendaMeeting)
+            Return Fundamentals.Model.Agenda.AgendaMeeting.LoadCompleted(provider, committeeId)
+        End Function
 
         Public Sub UpdateExplorerTypeAfterTreeSelectionChanged()
             RefreshList()
@@ -248,6 +253,11 @@ Namespace UserInterface.Agenda
         Public Sub New()
             MyBase.New(Nothing)
         End Sub
+
+        ''' <summary>Every meeting of the committee.</summary>
+        Protected Overrides Function LoadMeetings(provider As Fundamentals.Model.Provider, committeeId As Integer) As IEnumerable(Of Fundamentals.Model.Agenda.AgendaMeeting)
+            Return Fundamentals.Model.Agenda.AgendaMeeting.LoadByCommitteeId(provider, committeeId)
+        End Function
     End Class
 
     ''' <summary>

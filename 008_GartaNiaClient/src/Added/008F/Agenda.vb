@@ -1,0 +1,258 @@
+' The agenda jobs of the main window (a new committee, a new meeting of a committee, a new agenda
+' item of a meeting with the documents attached to it) and their forms, written from their callers
+' in this part (GartaNiaExplorer.2.vb: the agenda ribbon's buttons); committees, meetings, items and
+' attachments are saved through the agenda model of 009.
+Namespace ActionModel
+
+    Partial Public Class AgendaAction
+
+        ''' <summary>
+        ''' AgendaAddCommittee makes a committee under the node Id/Type (the agenda root or a
+        ''' folder); CMD_CREATE_MEETING a meeting of the committee selected in the agenda tree.
+        ''' OK when the form saved; ActionId then holds the new id and the tree and the explorer
+        ''' show it.
+        ''' </summary>
+        Protected Overrides Function ExecuteJob() As DialogResult
+            Dim provider As Fundamentals.Model.Provider = Common.MyApplication.Provider
+            Dim field As BaseClasses.GartaNiaObjectDocumentBase
+            Dim title As String
+            Select Case Job
+                Case Fundamentals.Enums.Job.AgendaAddCommittee
+                    Dim committee As Fundamentals.Model.Agenda.Committee = Fundamentals.Model.Agenda.Committee.Create(provider)
+                    committee.ParentId = Id
+                    committee.ParentType = Type
+                    field = New UserInterface.Agenda.CommitteeEditField(committee)
+                    title = Client.Label.GetLabel("@Agenda_NewCommittee")
+                Case Fundamentals.Enums.Job.CMD_CREATE_MEETING
+                    Dim committeeNode As Fundamentals.Model.Nodes.NodeBase = TryCast(Tree, UI.GartaniaTreeView.AgendaTree)?.SelectedNodeBase
+                    If committeeNode Is Nothing OrElse committeeNode.NodeType <> Fundamentals.Enums.NodeType.AgendaCommittee Then Return DialogResult.Cancel
+                    Dim meeting As Fundamentals.Model.Agenda.AgendaMeeting = Fundamentals.Model.Agenda.AgendaMeeting.Create(provider)
+                    meeting.AgendaCommitteeId = committeeNode.Id
+                    meeting.Status = Fundamentals.Model.Agenda.AgendaMeetingStatus.MeetingCreated
+                    field = New UserInterface.Agenda.AgendaMeetingEditField(meeting)
+                    title = Client.Label.GetLabel("@Agenda_NewMeeting")
+                Case Else
+                    Return DialogResult.Cancel
+            End Select
+            Return ShowAndRefresh(Me, field, title)
+        End Function
+
+        ''' <summary>
+        ''' A new agenda item of the meeting action.Id (the agenda item job of the agenda ribbon,
+        ''' started as a document job): its form, and the documents attached to it.
+        ''' </summary>
+        Public Shared Function NewAgendaItem(action As ActionBase) As DialogResult
+            Dim provider As Fundamentals.Model.Provider = Common.MyApplication.Provider
+            If action.Type <> Fundamentals.Enums.NodeType.AgendaMeeting Then Return DialogResult.Cancel
+            Dim meeting As Fundamentals.Model.Agenda.AgendaMeeting = Fundamentals.Model.Agenda.AgendaMeeting.LoadById(provider, action.Id, False)
+            If meeting Is Nothing Then Return DialogResult.Cancel
+            Dim item As Fundamentals.Model.Agenda.AgendaItem = Fundamentals.Model.Agenda.AgendaItem.Create(provider)
+            item.MeetingId = meeting.AgendaMeetingId
+            item.CommitteeId = meeting.AgendaCommitteeId
+            item.AgendaItemType = Fundamentals.Enums.AgendaItemType.MainAgenda
+            Return ShowAndRefresh(action, New UserInterface.Agenda.AgendaItemEditField(item), Client.Label.GetLabel("@Agenda_NewItem"))
+        End Function
+
+        ''' <summary>Opens the form; after a save the selected tree node's children and the explorer are loaded again.</summary>
+        Private Shared Function ShowAndRefresh(action As ActionBase, field As BaseClasses.GartaNiaObjectDocumentBase, title As String) As DialogResult
+            Using field
+                Dim result As DialogResult = CommonFunctions.OpenGartaniaObjectDocument(field.Key, field, title)
+                If result <> DialogResult.OK Then Return result
+                action.ActionId = CType(field, UserInterface.Agenda.IAgendaEditField).SavedId
+                Dim tree As UI.GartaniaTreeView.GartaniaTreeView = TryCast(action.Tree, UI.GartaniaTreeView.GartaniaTreeView)
+                If tree IsNot Nothing AndAlso tree.SelectedNode IsNot Nothing Then
+                    tree.LoadChildNodes(tree.SelectedNode)
+                    tree.SelectedNode.Expand()
+                End If
+                If TypeOf action.Explorer Is UserInterface.AgendaExplorer Then DirectCast(action.Explorer, UserInterface.AgendaExplorer).RefreshList()
+                Return result
+            End Using
+        End Function
+    End Class
+
+End Namespace
+
+Namespace UserInterface.Agenda
+
+    ''' <summary>An agenda form that saves one object; the id it was saved under.</summary>
+    Public Interface IAgendaEditField
+        ReadOnly Property SavedId As Integer
+    End Interface
+
+    ''' <summary>The form of a committee: its name, purpose and location.</summary>
+    Public Class CommitteeEditField
+        Inherits BaseClasses.GartaNiaObjectDocumentBase
+        Implements IAgendaEditField
+
+        Private ReadOnly _Committee As Fundamentals.Model.Agenda.Committee
+        Private ReadOnly _NameBox As New TextBox() With {.Dock = DockStyle.Top}
+        Private ReadOnly _LocationBox As New TextBox() With {.Dock = DockStyle.Top}
+        Private ReadOnly _PurposeBox As New TextBox() With {.Dock = DockStyle.Fill, .Multiline = True}
+
+        Public Sub New(committee As Fundamentals.Model.Agenda.Committee)
+            _Committee = committee
+            ObjectData = committee
+            Key = "Committee_" & If(committee.Id > 0, committee.Id.ToString(), Guid.NewGuid().ToString())
+            AddFields(Me, {"@General_Name", _NameBox, "@Agenda_Location", _LocationBox, "@General_Description", _PurposeBox})
+            _NameBox.Text = committee.Name
+            _LocationBox.Text = committee.Location
+            _PurposeBox.Text = committee.Purpose
+        End Sub
+
+        Public ReadOnly Property SavedId As Integer Implements IAgendaEditField.SavedId
+            Get
+                Return _Committee.Id
+            End Get
+        End Property
+
+        Public Overrides Function ValidateAndSave() As Boolean
+            Dim missing As Boolean = String.IsNullOrWhiteSpace(_NameBox.Text)
+            DocumentBaseErrorProvider.SetError(_NameBox, If(missing, Client.Label.GetLabel("@General_FieldIsMandatory"), String.Empty))
+            IsValidated = Not missing
+            If missing Then Return False
+            _Committee.Name = _NameBox.Text.Trim()
+            _Committee.Location = _LocationBox.Text.Trim()
+            _Committee.Purpose = _PurposeBox.Text
+            _Committee.Id = Fundamentals.Model.Agenda.Committee.Save(Provider, _Committee)
+            AfterSaveSuccess()
+            Return True
+        End Function
+
+        ''' <summary>
+        ''' Lays the labelled fields out from the top (label key, control, ...), with a save button
+        ''' at the bottom that saves and closes the form.
+        ''' </summary>
+        Friend Shared Sub AddFields(form As BaseClasses.GartaNiaObjectDocumentBase, fields As Object())
+            form.Size = New Size(480, 360)
+            Dim saveButton As New Button() With {.Dock = DockStyle.Bottom, .Text = Client.Label.GetLabel("@General_Save")}
+            For index As Integer = fields.Length - 2 To 0 Step -2
+                form.Controls.Add(CType(fields(index + 1), Control))
+                form.Controls.Add(New System.Windows.Forms.Label() With {.Dock = DockStyle.Top, .Text = Client.Label.GetLabel(CStr(fields(index)))})
+            Next
+            form.Controls.Add(saveButton)
+            AddHandler saveButton.Click, Sub(sender As Object, e As EventArgs) form.SaveAndClose()
+        End Sub
+    End Class
+
+    ''' <summary>
+    ''' The form of a meeting: its title, location and start (a meeting is held at a time: without
+    ''' a date the form says the field is mandatory).
+    ''' </summary>
+    Public Class AgendaMeetingEditField
+        Inherits BaseClasses.GartaNiaObjectDocumentBase
+        Implements IAgendaEditField
+
+        Private ReadOnly _Meeting As Fundamentals.Model.Agenda.AgendaMeeting
+        Private ReadOnly _TitleBox As New TextBox() With {.Dock = DockStyle.Top, .MaxLength = Fundamentals.Model.Agenda.AgendaMeeting.MEETING_TITLE_MAX_LENGTH}
+        Private ReadOnly _LocationBox As New TextBox() With {.Dock = DockStyle.Top}
+        Private ReadOnly _StartPicker As New DateTimePicker() With {.Dock = DockStyle.Top, .Format = DateTimePickerFormat.Custom, .CustomFormat = "g", .ShowCheckBox = True, .Checked = False}
+        Private ReadOnly _InfoBox As New TextBox() With {.Dock = DockStyle.Fill, .Multiline = True}
+
+        Public Sub New(meeting As Fundamentals.Model.Agenda.AgendaMeeting)
+            _Meeting = meeting
+            ObjectData = meeting
+            Key = "AgendaMeeting_" & If(meeting.AgendaMeetingId > 0, meeting.AgendaMeetingId.ToString(), Guid.NewGuid().ToString())
+            CommitteeEditField.AddFields(Me, {"@General_Title", _TitleBox, "@Agenda_Location", _LocationBox, "@General_Date", _StartPicker, "@General_Description", _InfoBox})
+            _TitleBox.Text = meeting.Title
+            _LocationBox.Text = meeting.Location
+            _InfoBox.Text = meeting.Info
+            If meeting.IsStartDateFilled Then
+                _StartPicker.Value = meeting.StartLocalTime
+                _StartPicker.Checked = True
+            End If
+        End Sub
+
+        Public ReadOnly Property SavedId As Integer Implements IAgendaEditField.SavedId
+            Get
+                Return _Meeting.AgendaMeetingId
+            End Get
+        End Property
+
+        Public Overrides Function ValidateAndSave() As Boolean
+            If String.IsNullOrWhiteSpace(_TitleBox.Text) OrElse Not _StartPicker.Checked Then
+                DocumentBaseErrorProvider.SetError(_TitleBox, If(String.IsNullOrWhiteSpace(_TitleBox.Text), Client.Label.GetLabel("@General_FieldIsMandatory"), String.Empty))
+                DocumentBaseErrorProvider.SetError(_StartPicker, If(_StartPicker.Checked, String.Empty, Client.Label.GetLabel("@General_FieldIsMandatory")))
+                IsValidated = False
+                Return False
+            End If
+            _Meeting.Title = _TitleBox.Text.Trim()
+            _Meeting.Location = _LocationBox.Text.Trim()
+            _Meeting.Info = _InfoBox.Text
+            _Meeting.StartLocalTime = _StartPicker.Value
+            _Meeting.EndLocalTime = _StartPicker.Value.AddHours(2)
+            _Meeting.AgendaMeetingId = _Meeting.Save()
+            IsValidated = True
+            AfterSaveSuccess()
+            Return True
+        End Function
+    End Class
+
+    ''' <summary>
+    ''' The form of an agenda item: its title and description and the documents attached to it
+    ''' (Attach picks a document of the tree). Saving writes the item, then its new attachments.
+    ''' </summary>
+    Public Class AgendaItemEditField
+        Inherits BaseClasses.GartaNiaObjectDocumentBase
+        Implements IAgendaEditField
+
+        Private ReadOnly _Item As Fundamentals.Model.Agenda.AgendaItem
+        Private ReadOnly _TitleBox As New TextBox() With {.Dock = DockStyle.Top}
+        Private ReadOnly _DescriptionBox As New TextBox() With {.Dock = DockStyle.Top, .Multiline = True, .Height = 60}
+        Private ReadOnly _AttachmentsList As New ListBox() With {.Dock = DockStyle.Fill, .DisplayMember = "DocumentTitle"}
+        Private ReadOnly _AttachButton As New Button() With {.Dock = DockStyle.Bottom, .Text = Client.Label.GetLabel("@Agenda_ItemAttachments")}
+
+        Public Sub New(item As Fundamentals.Model.Agenda.AgendaItem)
+            _Item = item
+            ObjectData = item
+            Key = "AgendaItem_" & If(item.AgendaItemId > 0, item.AgendaItemId.ToString(), Guid.NewGuid().ToString())
+            CommitteeEditField.AddFields(Me, {"@General_Title", _TitleBox, "@General_Description", _DescriptionBox, "@Agenda_ItemAttachments", _AttachmentsList})
+            Controls.Add(_AttachButton)
+            _TitleBox.Text = item.Title
+            _DescriptionBox.Text = item.Description
+            If item.AgendaItemId > 0 Then
+                For Each attachment As Fundamentals.Model.Agenda.AgendaAttachment In If(Fundamentals.Model.Agenda.AgendaAttachment.LoadByAgendaItemId(Provider, item.AgendaItemId), New Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.Agenda.AgendaAttachment))
+                    _AttachmentsList.Items.Add(attachment)
+                Next
+            End If
+            AddHandler _AttachButton.Click, Sub(sender As Object, e As EventArgs) AttachDocument()
+        End Sub
+
+        Public ReadOnly Property SavedId As Integer Implements IAgendaEditField.SavedId
+            Get
+                Return _Item.AgendaItemId
+            End Get
+        End Property
+
+        ''' <summary>Adds the document chosen in the tree to the item's attachments (saved with the item).</summary>
+        Private Sub AttachDocument()
+            Dim chosen As Fundamentals.Model.Nodes.NodeBase = Dialogs.SelectGartaNiaItem.PromptForDocument()
+            If chosen Is Nothing Then Return
+            Dim attachment As Fundamentals.Model.Agenda.AgendaAttachment = Fundamentals.Model.Agenda.AgendaAttachment.Create(Provider)
+            attachment.DocumentId = chosen.Id
+            attachment.OriginalDocumentId = chosen.Id
+            attachment.DocumentTitle = chosen.Name
+            attachment.Sorting = _AttachmentsList.Items.Count + 1
+            _AttachmentsList.Items.Add(attachment)
+        End Sub
+
+        Public Overrides Function ValidateAndSave() As Boolean
+            If String.IsNullOrWhiteSpace(_TitleBox.Text) Then
+                DocumentBaseErrorProvider.SetError(_TitleBox, Client.Label.GetLabel("@General_FieldIsMandatory"))
+                IsValidated = False
+                Return False
+            End If
+            _Item.Title = _TitleBox.Text.Trim()
+            _Item.Description = _DescriptionBox.Text
+            _Item.Save(True)
+            For Each attachment As Fundamentals.Model.Agenda.AgendaAttachment In _AttachmentsList.Items
+                If attachment.AgendaAttachmentId > 0 Then Continue For
+                attachment.AgendaItemId = _Item.AgendaItemId
+                attachment.Save()
+            Next
+            IsValidated = True
+            AfterSaveSuccess()
+            Return True
+        End Function
+    End Class
+
+End Namespace
