@@ -67,6 +67,22 @@ Public Class TabsTests
             If Not server.HasExited Then server.Kill()
         End Try
     End Sub
+    <Fact>
+    Public Sub OtherTabs_OpenBehindTheLicenceCheck()
+        Dim port = ServerStandIn.FreePort()
+        Dim server = ServerStandIn.Start(port, ServerStandIn.CopyData(), ServerStandIn.LogTo("TabsTests.server.log"))
+        Try
+            Dim output = ExplorerTry.RunInOwnProcess(port, "OtherTabs")
+            For Each opened In {"JournalButtonItem: JournalRibbonTabItem", "MailListButtonItem: MailListRibbonTabItem", "EPButtonItem: EPRibbonTabItem",
+                             "SigningButtonItem: SigningRibbonTabItem", "DigitalPostButtonItem: DigitalPostRibbonTabItem"}
+                Assert.Contains(opened, output)
+            Next
+            Assert.Contains("shipments: Annual accounts 2025 (Balance sheet)", output)
+            Assert.DoesNotContain("failed", output)
+        Finally
+            If Not server.HasExited Then server.Kill()
+        End Try
+    End Sub
 End Class
 
 ''' <summary>What the tries of the other tabs share: members by name, the forms a job opens.</summary>
@@ -299,4 +315,22 @@ Public Module AgendaTry
         explorer.BeginInvoke(New MethodInvoker(Sub() CType(Member(explorer, button), DevComponents.DotNetBar.BaseItem).RaiseClick()))
         Return WaitForObjectForm(host)
     End Function
+End Module
+
+''' <summary>
+''' The journal, mail list, external publishing, signing and digital post tabs: each navigation
+''' button opens its ribbon tab (the tab then checked is printed); the digital post tab lists demo's
+''' shipments.
+''' </summary>
+Public Module OtherTabsTry
+    Public Sub Run(explorer As Form)
+        For Each button In {"JournalButtonItem", "MailListButtonItem", "EPButtonItem", "SigningButtonItem", "DigitalPostButtonItem"}
+            Console.WriteLine(button & ": " & OnUi(explorer, Function()
+                                                               CType(Member(explorer, button), DevComponents.DotNetBar.BaseItem).RaiseClick()
+                                                               Return CType(CallMember(explorer, "GetCheckedTab"), DevComponents.DotNetBar.BaseItem).Name
+                                                           End Function))
+        Next
+        Dim post = Member(explorer, "DigitalPostExplorer")
+        Console.WriteLine("shipments: " & OnUi(explorer, Function() String.Join(", ", CType(Member(Member(post, "_Shipments"), "Items"), IEnumerable).Cast(Of DigitalPost.Shipment)().Select(Function(s) $"{s.MessageTitle} ({s.DocumentTitle})"))))
+    End Sub
 End Module

@@ -158,6 +158,23 @@ Partial Public Class JobHandler
                 Return ObjectAnswer(_Data.FindRecord("AgendaAttachment", "agendaAttachmentId", P_(p, "agendaAttachmentId")))
             Case "GartaNia_Fundamentals_Provider_AgendaAttachment_LoadByAgendaItemId"
                 Return ListAnswer(_Data.Records("AgendaAttachment").Where(Function(a) Attr(a, "agendaItemId") = P_(p, "agendaItemId")).OrderBy(Function(a) CInt(If(Attr(a, "sorting") = "", "0", Attr(a, "sorting")))))
+            ' ---- the journal: the files and documents filed under a journal item ----
+            Case "GetOrganizationHierachyByItemId"
+                Return ListAnswer(_Data.Nodes.Where(Function(n) {"File", "Document"}.Contains(n.Name.LocalName) AndAlso
+                    Attr(If(_Data.FindRecord(n.Name.LocalName, "id", Attr(n, "id")), New XElement("none")), "journalItemId") = P_(p, "itemId")).
+                    Select(Function(n) HierarchyItem(n)).Where(Function(i) i IsNot Nothing))
+
+            ' ---- digital post: the shipments a search query finds (who made them, their status, when they started) ----
+            Case "LoadSearchQuery"
+                Dim query As XElement = FirstObject(P_(p, "searchQuery"))
+                Dim since As DateTime = If(query.Attribute("startedDateFrom") Is Nothing, DateTime.MinValue, DateTime.Parse(Attr(query, "startedDateFrom"), Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.AdjustToUniversal))
+                Dim till As DateTime = If(query.Attribute("startedDateTo") Is Nothing, DateTime.MaxValue, DateTime.Parse(Attr(query, "startedDateTo"), Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.AdjustToUniversal))
+                Return ListAnswer(_Data.Records("Shipment").Where(Function(s) (query.Attribute("userId") Is Nothing OrElse Attr(s, "cBy") = Attr(query, "userId")) AndAlso
+                    (query.Attribute("shipmentStatusId") Is Nothing OrElse Attr(s, "s") = Attr(query, "shipmentStatusId")) AndAlso
+                    DateTime.Parse(Attr(s, "c"), Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.AdjustToUniversal) >= since AndAlso
+                    DateTime.Parse(Attr(s, "c"), Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.AdjustToUniversal) <= till))
+            Case "LoadMessagesByShipmentId"
+                Return ListAnswer(_Data.Records("Message").Where(Function(m) Attr(m, "shId") = P_(p, "shI")))
         End Select
         Return Nothing
     End Function

@@ -198,7 +198,8 @@ Partial Public Class JobHandler
                  "Alert_LoadActive", "Alert_LoadNew", "AlertLoadActiveDesktopAlerts", "Alert_LoadCompleted", "Alert_LoadById", "Alert_Save", "Alert_Complete", "Alert_Delete",
                  "Agenda_CommitteeSave", "Agenda_CommitteeLoadById", "Agenda_MeetingSave", "Agenda_MeetingLoadById", "Agenda_Meeting_LoadByCommitteeId",
                  "Agenda_MeetingLoadUpcoming", "Agenda_MeetingLoadCompleted", "Agenda_CommitteeMemberLoadByCommitteeId", "AgendaItem_Save", "AgendaItem_LoadById", "GartaNia_Fundamentals_Provider_AgendaAttachment_Save",
-                 "GartaNia_Fundamentals_Provider_AgendaAttachment_LoadById", "GartaNia_Fundamentals_Provider_AgendaAttachment_LoadByAgendaItemId"
+                 "GartaNia_Fundamentals_Provider_AgendaAttachment_LoadById", "GartaNia_Fundamentals_Provider_AgendaAttachment_LoadByAgendaItemId",
+                 "GetOrganizationHierachyByItemId", "LoadSearchQuery", "LoadMessagesByShipmentId"
                 Return RunTabsJob(name, p, caller)
 
             ' ---- what the user may do on a record (JobHandler.Permission.vb) ----

@@ -500,7 +500,8 @@ Namespace Model.Explorers
                 AndAlso setting <> SettingEnum.AccumulatedTasksColumnViewLevel _
                 AndAlso setting <> SettingEnum.UploadQueueColumnViewLevel _
                 AndAlso setting <> SettingEnum.AddressBook_ColumnView_For_MailList _
-                AndAlso setting <> SettingEnum.ColumnViewForAddressBook Then
+                AndAlso setting <> SettingEnum.ColumnViewForAddressBook _
+                AndAlso setting <> SettingEnum.DocumentMailListExplorerView Then
 
                 Throw New ArgumentException("Only settings, which are used for describing Column views are allowed")
             End If
