@@ -212,6 +212,16 @@ Partial Public Class JobHandler
                  "AttachPersonToCompany", "DeleteCompanyPersonRelation", "EnablePrimaryContact", "DisablePrimaryContact",
                  "Group_Model_LoadById", "User_LoadUsersByGroupId", "User_LoadByGroupId", "Group_CheckName", "Group_Save", "Group_AddUser", "Group_RemoveUser", "Group_Delete"
                 Return RunAddressBookJob(name, p, caller)
+            ' ---- the other tabs: tasks, alerts and subscriptions, agenda, journal, digital post, mail lists, publishing (JobHandler.Tabs.vb) ----
+            Case "LoadAllNotificationsByType", "LoadAllNotificationsByTypeAndUser", "LoadAllNotificationsByList", "LoadNotificationById", "SaveNotification",
+                 "DeleteNotification", "MoveTask", "TaskList_LoadById", "TaskList_Save", "TaskType_LoadById", "UserInformation_LoadById", "Group_LoadGroupsByUserIdWithParents",
+                 "JobSubscriptionSave", "JobSubscriptionLoadByObject", "JobSubscriptionGetAllByObject", "JobSubscriptionDelete",
+                 "Alert_LoadActive", "Alert_LoadNew", "AlertLoadActiveDesktopAlerts", "Alert_LoadCompleted", "Alert_LoadById", "Alert_Save", "Alert_Complete", "Alert_Delete",
+                 "Agenda_CommitteeSave", "Agenda_CommitteeLoadById", "Agenda_MeetingSave", "Agenda_MeetingLoadById", "Agenda_Meeting_LoadByCommitteeId",
+                 "Agenda_MeetingLoadUpcoming", "Agenda_MeetingLoadCompleted", "Agenda_CommitteeMemberLoadByCommitteeId", "AgendaItem_Save", "AgendaItem_LoadById", "GartaNia_Fundamentals_Provider_AgendaAttachment_Save",
+                 "GartaNia_Fundamentals_Provider_AgendaAttachment_LoadById", "GartaNia_Fundamentals_Provider_AgendaAttachment_LoadByAgendaItemId",
+                 "GetOrganizationHierachyByItemId", "LoadSearchQuery", "LoadMessagesByShipmentId"
+                Return RunTabsJob(name, p, caller)
 
             ' ---- what the user may do on a record (JobHandler.Permission.vb) ----
             Case "LoadPermission", "HasPermission"

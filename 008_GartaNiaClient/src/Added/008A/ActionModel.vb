@@ -112,9 +112,11 @@ Namespace ActionModel
 
         ''' <summary>
         ''' Edits the properties of the document Id (DocumentShowDetail and the edit jobs) or shows
-        ''' them read only (the view jobs); other jobs are not document form jobs.
+        ''' them read only (the view jobs); other jobs are not document form jobs. A new agenda
+        ''' item (a document of a meeting) is the agenda's job.
         ''' </summary>
         Protected Overrides Function ExecuteJob() As DialogResult
+            If Job = Fundamentals.Enums.Job.AddToDictionaryDualNode Then Return AgendaAction.NewAgendaItem(Me)
             Dim document As Fundamentals.Model.Document = If(Me.Document, Fundamentals.Model.Document.LoadById(Common.MyApplication.Provider, Id))
             If SkipPermissionCheck = False AndAlso CanViewDocument(document) <> ReasonForbiddenShow.None Then Return DialogResult.Cancel
             Dim canEdit As Boolean = CommonFunctions.DocumentPermission(Id).HasPermission(Fundamentals.Enums.Function.Document_EditProperties)
@@ -234,7 +236,7 @@ Namespace ActionModel
     End Class
 
     ''' <summary>The task list jobs.</summary>
-    Public Class TaskListAction
+    Partial Public Class TaskListAction
         Inherits ActionBase
     End Class
 
@@ -244,7 +246,7 @@ Namespace ActionModel
     End Class
 
     ''' <summary>The letter mailing list jobs.</summary>
-    Public Class LetterMailingListAction
+    Partial Public Class LetterMailingListAction
         Inherits ActionBase
     End Class
 
@@ -259,12 +261,12 @@ Namespace ActionModel
     End Class
 
     ''' <summary>The agenda jobs.</summary>
-    Public Class AgendaAction
+    Partial Public Class AgendaAction
         Inherits ActionBase
     End Class
 
     ''' <summary>The digital post jobs.</summary>
-    Public Class DigitalPostAction
+    Partial Public Class DigitalPostAction
         Inherits ActionBase
     End Class
 
@@ -279,7 +281,7 @@ Namespace ActionModel
     End Class
 
     ''' <summary>The alert jobs.</summary>
-    Public Class AlertAction
+    Partial Public Class AlertAction
         Inherits ActionBase
     End Class
 
