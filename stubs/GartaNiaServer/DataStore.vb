@@ -98,6 +98,24 @@ Public Class DataStore
     End Function
 
     ''' <summary>
+    ''' Stores the user element the client sent in place of the one with its userId; a user with
+    ''' userId 0 becomes a new account (without a password) under the next free userId.
+    ''' </summary>
+    Public Function SaveUser(ByVal user As XElement) As Integer
+        Dim userId As Integer = CInt(If(CStr(user.Attribute("userId")), "0"))
+        Dim existing As XElement = If(userId > 0, FindUser("userId", userId.ToString()), Nothing)
+        If existing IsNot Nothing Then
+            existing.ReplaceWith(user)
+        Else
+            userId = FindUsers().Select(Function(u) CInt(u.Attribute("userId"))).DefaultIfEmpty(0).Max() + 1
+            user.SetAttributeValue("userId", userId)
+            Section("users").Add(New XElement("account", user))
+        End If
+        Save()
+        Return userId
+    End Function
+
+    ''' <summary>
     ''' Gives the user a new salt and stores the hash of password with it. False when no user has
     ''' that account (or id).
     ''' </summary>

@@ -44,7 +44,7 @@ Partial Public Class JobHandler
             Case "UserDefinedMenu_LoadGlobalMenu"
                 Return ObjectAnswer(_Data.Records("UserDefinedMenu").FirstOrDefault(Function(r) CStr(r.Attribute("isGlobal")) = "1"))
             Case "SearchCriteria_LoadByType"
-                Return ListAnswer(_Data.Records("SearchCriteria").Where(Function(r) CStr(r.Attribute("type")) = P_(p, "searchCriteriaType")))
+                Return ListAnswer(_Data.Records("SearchCriteria").Where(Function(r) CStr(r.Attribute("searchCriteriaType")) = P_(p, "searchCriteriaType")))
             Case "LoadAllByUserId"
                 Return DictionaryOfLists(_Data.Records("UserPreferences").Where(Function(r) CStr(r.Attribute("userId")) = P_(p, "userId")), "type", "UserPreferencesEnum")
             Case "CustomSendTo_Command_LoadAllByCurrentUserId"

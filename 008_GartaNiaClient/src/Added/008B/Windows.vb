@@ -4,7 +4,8 @@ Namespace UserInterface.Forms
 
     ''' <summary>
     ''' The administration window: each administration view is a tab of AdministrationTabControl
-    ''' (the main window adds and finds the tabs by name).
+    ''' (the main window adds and finds the tabs by name). It opens on the lists of the users, the
+    ''' organisational units and the document types.
     ''' </summary>
     Public Class AdministrationExplorer
         Inherits BaseClasses.GartaNiaBaseForm
@@ -29,6 +30,21 @@ Namespace UserInterface.Forms
             Size = New Size(900, 640)
             Text = Client.Label.GetLabel("@General_Administration")
             Controls.Add(AdministrationTabControl)
+            AddListTab("Users", New User.UsersForm())
+            AddListTab("OrganizationalUnits", New OU.OrganizationalUnitsForm())
+            AddListTab("DocumentTypes", New DocumentTypesForm())
+            AdministrationTabControl.SelectedTab = AdministrationTabControl.Tabs(0)
+        End Sub
+
+        ''' <summary>A tab named name that holds the list window.</summary>
+        Private Sub AddListTab(name As String, list As ModelListForm)
+            list.TopLevel = False
+            list.FormBorderStyle = FormBorderStyle.None
+            list.Dock = DockStyle.Fill
+            Dim tab As DevComponents.DotNetBar.TabItem = AdministrationTabControl.CreateTab(list.Text)
+            tab.Name = name
+            tab.AttachedControl.Controls.Add(list)
+            list.Show()
         End Sub
     End Class
 
@@ -58,13 +74,18 @@ Namespace UserInterface.Forms
             LoadSettings()
         End Sub
 
-        ''' <summary>Lists the settings and their current values.</summary>
+        ''' <summary>
+        ''' Lists the settings and their current values: the stored values are loaded once, a setting
+        ''' with none shows the default value of its type (saved like any other once changed).
+        ''' </summary>
         Private Sub LoadSettings()
             _Grid.Rows.Clear()
             Dim provider As Fundamentals.Model.Provider = Common.MyApplication.Provider
             If provider Is Nothing Then Return
+            Fundamentals.Model.Setting.Value.LoadNew(provider, Common.MyApplication.ApplicationUserPreferences)
             For Each setting As Fundamentals.Model.Setting.SettingEnum In [Enum].GetValues(GetType(Fundamentals.Model.Setting.SettingEnum)).Cast(Of Fundamentals.Model.Setting.SettingEnum).Distinct()
-                Dim value As Fundamentals.Model.Setting.Value = Fundamentals.Model.Setting.Value.GetValueNew(provider, setting)
+                Dim value As Fundamentals.Model.Setting.Value = Nothing
+                If Not Fundamentals.Model.Setting.Value.AllValueStringsNew.TryGetValue(setting, value) Then value = Fundamentals.Model.Setting.Value.GetDefaultValue(provider, setting)
                 If value Is Nothing Then Continue For
                 Dim index As Integer = _Grid.Rows.Add(setting.ToString(), value.ValueString(Fundamentals.Model.Setting.TypeSetting.StringValue))
                 _Grid.Rows(index).Tag = value

@@ -7,8 +7,11 @@ Imports System.Windows.Forms
 Namespace UserInterface.Forms
 
     ''' <summary>
-    ''' A window that lists records in a read-only grid (one column per public property of the
-    ''' records); Refresh loads them again. The records come from the loader given when made.
+    ''' A window that lists records in a grid (the properties ShowColumns names, else one column per
+    ''' public property of the records); Refresh loads them again. The records come from the loader
+    ''' given when made. A window that calls AllowEditing lets the user change the properties it
+    ''' names and add records (NewRecord): Save checks each changed record (CheckRecord, whose
+    ''' message is shown and stops the save) and saves it (SaveRecord), then loads the list again.
     ''' </summary>
     Public Class ModelListForm
         Inherits BaseClasses.GartaNiaBaseForm
@@ -20,6 +23,10 @@ Namespace UserInterface.Forms
         Private ReadOnly _CloseButton As New Button() With {.AutoSize = True, .DialogResult = DialogResult.Cancel}
         Private ReadOnly _RefreshButton As New Button() With {.AutoSize = True}
         Private ReadOnly _Loader As Func(Of Fundamentals.Model.Provider, IEnumerable)
+        Private _Records As IList
+        Private _EditableColumns As String() = New String() {}
+        ' The records the user changed or added since they were loaded, in that order.
+        Private ReadOnly _ChangedRecords As New List(Of Object)
 
         Public Sub New(titleLabel As String, loader As Func(Of Fundamentals.Model.Provider, IEnumerable))
             _Loader = loader
@@ -34,6 +41,8 @@ Namespace UserInterface.Forms
             Controls.Add(Grid)
             Controls.Add(ButtonPanel)
             AddHandler _RefreshButton.Click, Sub(sender As Object, e As EventArgs) LoadRecords()
+            AddHandler Grid.CellValueChanged, AddressOf Grid_CellValueChanged
+            AddHandler Grid.DataError, AddressOf Grid_DataError
         End Sub
 
         Protected Overrides Sub OnLoad(e As EventArgs)
@@ -55,6 +64,74 @@ Namespace UserInterface.Forms
             End Get
         End Property
 
+        ''' <summary>The grid shows these properties of the records (of type T), in this order.</summary>
+        Protected Sub ShowColumns(Of T)(ParamArray propertyNames As String())
+            Grid.AutoGenerateColumns = False
+            For Each name As String In propertyNames
+                Dim column As DataGridViewColumn
+                If GetType(T).GetProperty(name).PropertyType Is GetType(Boolean) Then
+                    column = New DataGridViewCheckBoxColumn()
+                Else
+                    column = New DataGridViewTextBoxColumn()
+                End If
+                column.Name = name
+                column.DataPropertyName = name
+                column.HeaderText = name
+                Grid.Columns.Add(column)
+            Next
+        End Sub
+
+        ''' <summary>
+        ''' The user may change the named properties; a Save button (and a New button, when withNew)
+        ''' is added.
+        ''' </summary>
+        Protected Sub AllowEditing(withNew As Boolean, ParamArray propertyNames As String())
+            _EditableColumns = propertyNames
+            Grid.ReadOnly = False
+            Dim saveButton As New Button() With {.AutoSize = True, .Text = Client.Label.GetLabel("@General_Save")}
+            AddHandler saveButton.Click, Sub(sender As Object, e As EventArgs) SaveChanges()
+            ButtonPanel.Controls.Add(saveButton)
+            If withNew Then
+                Dim newButton As New Button() With {.AutoSize = True, .Text = Client.Label.GetLabel("@General_New")}
+                AddHandler newButton.Click, Sub(sender As Object, e As EventArgs) AddNewRecord()
+                ButtonPanel.Controls.Add(newButton)
+            End If
+        End Sub
+
+        ''' <summary>Adds a button that runs action on the selected record and then loads the list again.</summary>
+        Protected Sub AddRecordButton(labelAlias As String, action As Action(Of Object))
+            Dim button As New Button() With {.AutoSize = True, .Text = Client.Label.GetLabel(labelAlias)}
+            AddHandler button.Click, Sub(sender As Object, e As EventArgs)
+                                         Dim record As Object = SelectedRecord
+                                         If record Is Nothing Then Return
+                                         Try
+                                             action(record)
+                                         Catch ex As Exception
+                                             MsgBox(ex.Message, MsgBoxStyle.Exclamation)
+                                         End Try
+                                         LoadRecords()
+                                     End Sub
+            ButtonPanel.Controls.Add(button)
+        End Sub
+
+        ''' <summary>A new record of the list, Nothing where the window adds none.</summary>
+        Protected Overridable Function NewRecord(provider As Fundamentals.Model.Provider) As Object
+            Return Nothing
+        End Function
+
+        ''' <summary>What is wrong with the record, as the message the user is shown; Nothing when it may be saved.</summary>
+        Protected Overridable Function CheckRecord(record As Object) As String
+            Return Nothing
+        End Function
+
+        Protected Overridable Sub SaveRecord(record As Object)
+        End Sub
+
+        ''' <summary>The message that a field the user must fill in (its label alias given) is empty.</summary>
+        Protected Shared Function MandatoryMessage(fieldLabel As String) As String
+            Return Client.Label.GetLabel("@General_FieldIsMandatory", Client.Label.GetLabel(fieldLabel))
+        End Function
+
         ''' <summary>Loads the records (again) into the grid; a failure is shown and leaves the grid empty.</summary>
         Public Sub LoadRecords()
             Dim records As IEnumerable = Nothing
@@ -63,7 +140,67 @@ Namespace UserInterface.Forms
             Catch ex As Exception
                 Common.MyApplication.MsgBox(ex.Message, MsgBoxStyle.Exclamation)
             End Try
-            Grid.DataSource = If(TryCast(records, IList), New List(Of Object)(If(records, New Object() {}).Cast(Of Object)()))
+            _ChangedRecords.Clear()
+            _Records = If(TryCast(records, IList), New List(Of Object)(If(records, New Object() {}).Cast(Of Object)()))
+            BindRecords()
+        End Sub
+
+        Private Sub BindRecords()
+            Grid.DataSource = Nothing
+            Grid.DataSource = _Records
+            For Each column As DataGridViewColumn In Grid.Columns
+                column.ReadOnly = Not _EditableColumns.Contains(column.DataPropertyName)
+            Next
+        End Sub
+
+        ''' <summary>Adds a new record (NewRecord) at the end of the list and selects it.</summary>
+        Public Sub AddNewRecord()
+            Dim record As Object = NewRecord(Provider)
+            If record Is Nothing OrElse _Records Is Nothing Then Return
+            Grid.EndEdit()
+            _Records.Add(record)
+            _ChangedRecords.Add(record)
+            BindRecords()
+            If Grid.Rows.Count > 0 Then Grid.CurrentCell = Grid.Rows(Grid.Rows.Count - 1).Cells.Cast(Of DataGridViewCell)().FirstOrDefault(Function(c) c.Visible AndAlso Not c.ReadOnly)
+        End Sub
+
+        ''' <summary>
+        ''' Saves the changed and added records. The first that CheckRecord (or the server) refuses is
+        ''' selected and its message shown; it and the records after it stay unsaved.
+        ''' </summary>
+        Public Function SaveChanges() As Boolean
+            Grid.EndEdit()
+            For Each record As Object In _ChangedRecords.ToList()
+                Dim message As String = CheckRecord(record)
+                If message Is Nothing Then
+                    Try
+                        SaveRecord(record)
+                    Catch ex As Exception
+                        message = ex.Message
+                    End Try
+                End If
+                If message IsNot Nothing Then
+                    Dim index As Integer = _Records.IndexOf(record)
+                    If index >= 0 AndAlso index < Grid.Rows.Count Then Grid.Rows(index).Selected = True
+                    MsgBox(message, MsgBoxStyle.Exclamation)
+                    Return False
+                End If
+                _ChangedRecords.Remove(record)
+            Next
+            LoadRecords()
+            Return True
+        End Function
+
+        Private Sub Grid_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs)
+            If e.RowIndex < 0 OrElse e.RowIndex >= Grid.Rows.Count Then Return
+            Dim record As Object = Grid.Rows(e.RowIndex).DataBoundItem
+            If record IsNot Nothing AndAlso Not _ChangedRecords.Contains(record) Then _ChangedRecords.Add(record)
+        End Sub
+
+        ''' <summary>A value the property cannot take (a text in a number column ...) is refused with its message.</summary>
+        Private Sub Grid_DataError(sender As Object, e As DataGridViewDataErrorEventArgs)
+            e.ThrowException = False
+            If e.Exception IsNot Nothing Then MsgBox(e.Exception.Message, MsgBoxStyle.Exclamation)
         End Sub
     End Class
 
@@ -161,6 +298,17 @@ Namespace UserInterface.Forms
                                                    .Where(Function(t) t <> Fundamentals.Enums.UserDefinedMenuType.NotSet) _
                                                    .SelectMany(Function(t) Fundamentals.Model.Menu.UserDefinedMenu.LoadByType(p, t)).ToList())
             Controls.Add(MenuBuilderTabControl)
+            ShowColumns(Of Fundamentals.Model.Menu.UserDefinedMenu)("Title", "Type")
+            AllowEditing(False, "Title")
+        End Sub
+
+        Protected Overrides Function CheckRecord(record As Object) As String
+            If String.IsNullOrWhiteSpace(DirectCast(record, Fundamentals.Model.Menu.UserDefinedMenu).Title) Then Return MandatoryMessage("@General_Name")
+            Return Nothing
+        End Function
+
+        Protected Overrides Sub SaveRecord(record As Object)
+            Fundamentals.Model.Menu.UserDefinedMenu.Save(Provider, DirectCast(record, Fundamentals.Model.Menu.UserDefinedMenu))
         End Sub
     End Class
 
@@ -170,19 +318,48 @@ Namespace UserInterface.Forms
 
         Public Sub New()
             MyBase.New("@General_ReportManager", Function(p) Fundamentals.Model.LicenseManager.Reporting.Report.LoadAll(p))
+            ShowColumns(Of Fundamentals.Model.LicenseManager.Reporting.Report)("ReportName", "Description", "Active")
+            AllowEditing(False, "ReportName", "Description", "Active")
+        End Sub
+
+        Protected Overrides Function CheckRecord(record As Object) As String
+            If String.IsNullOrWhiteSpace(DirectCast(record, Fundamentals.Model.LicenseManager.Reporting.Report).ReportName) Then Return MandatoryMessage("@General_Name")
+            Return Nothing
+        End Function
+
+        Protected Overrides Sub SaveRecord(record As Object)
+            DirectCast(record, Fundamentals.Model.LicenseManager.Reporting.Report).Save()
         End Sub
     End Class
 
-    ''' <summary>The webhooks: the model of this version holds none, so the list is empty.</summary>
+    ''' <summary>The webhooks: the address each calls, whether it is enabled.</summary>
     Public Class WebhooksManagerForm
         Inherits ModelListForm
 
         Public Sub New()
-            MyBase.New("@General_WebhookManager", Nothing)
+            MyBase.New("@General_WebhookManager", Function(p) Fundamentals.Model.WebHook.WebHook.LoadAll(p))
+            ShowColumns(Of Fundamentals.Model.WebHook.WebHook)("Name", "Enabled", "Url", "Description")
+            AllowEditing(True, "Name", "Enabled", "Url", "Description")
+        End Sub
+
+        Protected Overrides Function NewRecord(provider As Fundamentals.Model.Provider) As Object
+            Return Fundamentals.Model.WebHook.WebHook.Create(provider)
+        End Function
+
+        Protected Overrides Function CheckRecord(record As Object) As String
+            If String.IsNullOrWhiteSpace(DirectCast(record, Fundamentals.Model.WebHook.WebHook).Name) Then Return MandatoryMessage("@General_Name")
+            Return Nothing
+        End Function
+
+        Protected Overrides Sub SaveRecord(record As Object)
+            DirectCast(record, Fundamentals.Model.WebHook.WebHook).Save()
         End Sub
     End Class
 
-    ''' <summary>The modules of the licence and whether each is licensed.</summary>
+    ''' <summary>
+    ''' The modules of the licence: those the licence given holds, else (none given, as when no key
+    ''' was entered) those of the licence the program's own check accepted.
+    ''' </summary>
     Public Class LicenseModules
         Inherits ModelListForm
 
@@ -190,37 +367,51 @@ Namespace UserInterface.Forms
         Public Property StyleCommandExist As Boolean
 
         Public Sub New(license As Fundamentals.Model.License.License)
-            MyBase.New("@General_LicenseModules", Function(p) [Enum].GetValues(GetType(Fundamentals.Model.License.LicenseType)).Cast(Of Fundamentals.Model.License.LicenseType)().Distinct() _
-                                                      .Select(Function(t) New LicenseModuleRow(t, license IsNot Nothing AndAlso license.HasModule(t))).ToList())
+            MyBase.New("@General_LicenseModules", Function(p) If(If(license, Fundamentals.Model.License.License.GetLicense(p))?.LicenseModuleCollection?.Values, Enumerable.Empty(Of Fundamentals.Model.License.LicenseModule)()) _
+                                                      .Select(Function(m) New LicenseModuleRow(m)).ToList())
         End Sub
 
         ''' <summary>One module of the licence.</summary>
         Public Class LicenseModuleRow
-            Public Sub New(type As Fundamentals.Model.License.LicenseType, licensed As Boolean)
-                Me.Module = type
-                Me.Licensed = licensed
+            Public Sub New(licenseModule As Fundamentals.Model.License.LicenseModule)
+                ModuleId = licenseModule.ModuleId
+                Me.Module = Fundamentals.Model.License.License.GetLicenseTypeName(Fundamentals.Model.License.License.GetLicenseTypeByModuleId(licenseModule.ModuleId))
+                Count = licenseModule.Count
             End Sub
 
-            Public ReadOnly Property [Module] As Fundamentals.Model.License.LicenseType
-            Public ReadOnly Property Licensed As Boolean
+            Public ReadOnly Property ModuleId As Integer
+            Public ReadOnly Property [Module] As String
+            Public ReadOnly Property Count As Integer
         End Class
     End Class
 
-    ''' <summary>The labels (texts) of the user interface.</summary>
+    ''' <summary>
+    ''' The labels (texts) of the user interface: the original text of each in the user's language
+    ''' and the custom text that replaces it, which the user may change.
+    ''' </summary>
     Public Class LabelEditForm
         Inherits ModelListForm
 
         Public Sub New()
             MyBase.New("@General_Labels", Function(p) Fundamentals.Model.Localization.Label.LoadAll(p))
+            ShowColumns(Of Fundamentals.Model.Localization.Label)("Alias", "OriginalText", "CustomText")
+            AllowEditing(False, "CustomText")
+        End Sub
+
+        Protected Overrides Sub SaveRecord(record As Object)
+            DirectCast(record, Fundamentals.Model.Localization.Label).Save()
+            Client.LabelEditChangeTracker.MarkChanged()
         End Sub
     End Class
 
-    ''' <summary>The mobile devices of the users.</summary>
+    ''' <summary>The mobile devices signed in by the users; Delete signs the selected one out.</summary>
     Public Class ActiveMobileUsers
         Inherits ModelListForm
 
         Public Sub New()
             MyBase.New("@General_ActiveMobileUsers", Function(p) Fundamentals.Model.Users.UserMobile.LoadAll(p))
+            ShowColumns(Of Fundamentals.Model.Users.UserMobile)("UserName", "DeviceId", "FirstRequest", "LastRequest", "Expires")
+            AddRecordButton("@General_Delete", Sub(record) Fundamentals.Model.Users.UserMobile.Delete(Provider, DirectCast(record, Fundamentals.Model.Users.UserMobile).UserMobileId))
         End Sub
     End Class
 
@@ -271,6 +462,7 @@ Namespace UserInterface.Logs
 
         Public Sub New()
             MyBase.New("@General_Log", Function(p) Fundamentals.Model.Log.LogEntry.LoadLog(p, Fundamentals.Model.Log.SearchQuery.Create(p)))
+            ShowColumns(Of Fundamentals.Model.Log.LogEntry)("ActionDate", "PerformedBy_DisplayName", "ActionId", "ItemName")
         End Sub
     End Class
 
@@ -280,6 +472,7 @@ Namespace UserInterface.Logs
 
         Public Sub New()
             MyBase.New("@General_PermissionLog", Function(p) Fundamentals.Model.Log.PermissionLogEntry.LoadPermissionLog(p, Fundamentals.Model.Log.PermissionLogSearchQuery.Create(p)))
+            ShowColumns(Of Fundamentals.Model.Log.PermissionLogEntry)("ActionDate", "PerformedBy_DisplayName", "Action", "Name", "Role", "OuItemName")
         End Sub
     End Class
 
@@ -289,6 +482,7 @@ Namespace UserInterface.Logs
 
         Public Sub New()
             MyBase.New("@General_SearchLog", Function(p) Fundamentals.Model.SearchLogItem.LoadLog(p, Fundamentals.Model.Log.SearchQuery.Create(p)))
+            ShowColumns(Of Fundamentals.Model.SearchLogItem)("SearchDate", "SearcherName", "Query", "NumberOfResults")
         End Sub
     End Class
 End Namespace
@@ -300,6 +494,21 @@ Namespace UserInterface.Archiving
 
         Public Sub New()
             MyBase.New("@General_Archiving", Function(p) Fundamentals.Model.DocumentBox.CaseArchiveMapping.LoadAll(p))
+            ShowColumns(Of Fundamentals.Model.DocumentBox.CaseArchiveMapping)("Name", "FileTypeIsUsed", "FileTypeId")
+            AllowEditing(True, "Name", "FileTypeIsUsed", "FileTypeId")
+        End Sub
+
+        Protected Overrides Function NewRecord(provider As Fundamentals.Model.Provider) As Object
+            Return Fundamentals.Model.DocumentBox.CaseArchiveMapping.Create(provider)
+        End Function
+
+        Protected Overrides Function CheckRecord(record As Object) As String
+            If String.IsNullOrWhiteSpace(DirectCast(record, Fundamentals.Model.DocumentBox.CaseArchiveMapping).Name) Then Return Forms.ModelListForm.MandatoryMessage("@General_Name")
+            Return Nothing
+        End Function
+
+        Protected Overrides Sub SaveRecord(record As Object)
+            DirectCast(record, Fundamentals.Model.DocumentBox.CaseArchiveMapping).Save()
         End Sub
     End Class
 End Namespace
@@ -311,17 +520,47 @@ Namespace UserInterface.DatabaseConnection
 
         Public Sub New()
             MyBase.New("@General_DatabaseConnections", Function(p) Fundamentals.Model.DatabaseConnection.DatabaseConnection.LoadAll(p))
+            ShowColumns(Of Fundamentals.Model.DatabaseConnection.DatabaseConnection)("Name", "Server", "Database", "User", "Password")
+            AllowEditing(True, "Name", "Server", "Database", "User", "Password")
+        End Sub
+
+        Protected Overrides Function NewRecord(provider As Fundamentals.Model.Provider) As Object
+            Return Fundamentals.Model.DatabaseConnection.DatabaseConnection.Create(provider)
+        End Function
+
+        Protected Overrides Function CheckRecord(record As Object) As String
+            If String.IsNullOrWhiteSpace(DirectCast(record, Fundamentals.Model.DatabaseConnection.DatabaseConnection).Name) Then Return Forms.ModelListForm.MandatoryMessage("@General_Name")
+            Return Nothing
+        End Function
+
+        Protected Overrides Sub SaveRecord(record As Object)
+            Fundamentals.Model.DatabaseConnection.DatabaseConnection.Save(Provider, DirectCast(record, Fundamentals.Model.DatabaseConnection.DatabaseConnection))
         End Sub
     End Class
 End Namespace
 
 Namespace UserInterface.Currency
-    ''' <summary>The currencies.</summary>
+    ''' <summary>The currencies: their codes and names, which is disabled and which is the quote currency.</summary>
     Public Class CurrencyManagerForm
         Inherits Forms.ModelListForm
 
         Public Sub New()
             MyBase.New("@General_Currencies", Function(p) Fundamentals.Model.Currency.Currency.LoadAll(p))
+            ShowColumns(Of Fundamentals.Model.Currency.Currency)("CurrencyCode", "CurrencyName", "Disabled", "IsQuoteCurrency")
+            AllowEditing(True, "CurrencyCode", "CurrencyName", "Disabled", "IsQuoteCurrency")
+        End Sub
+
+        Protected Overrides Function NewRecord(provider As Fundamentals.Model.Provider) As Object
+            Return Fundamentals.Model.Currency.Currency.Create(provider)
+        End Function
+
+        Protected Overrides Function CheckRecord(record As Object) As String
+            If String.IsNullOrWhiteSpace(DirectCast(record, Fundamentals.Model.Currency.Currency).CurrencyCode) Then Return MandatoryMessage("@Currency_CurrencyCode")
+            Return Nothing
+        End Function
+
+        Protected Overrides Sub SaveRecord(record As Object)
+            DirectCast(record, Fundamentals.Model.Currency.Currency).Save()
         End Sub
     End Class
 End Namespace
@@ -333,6 +572,21 @@ Namespace UserInterface.APIManager
 
         Public Sub New()
             MyBase.New("@General_APIManager", Function(p) Fundamentals.Model.API.APIApplication.LoadAll(p))
+            ShowColumns(Of Fundamentals.Model.API.APIApplication)("Name", "IsActive", "ApiKey", "CreatedByName")
+            AllowEditing(True, "Name", "IsActive")
+        End Sub
+
+        Protected Overrides Function NewRecord(provider As Fundamentals.Model.Provider) As Object
+            Return Fundamentals.Model.API.APIApplication.Create(provider)
+        End Function
+
+        Protected Overrides Function CheckRecord(record As Object) As String
+            If String.IsNullOrWhiteSpace(DirectCast(record, Fundamentals.Model.API.APIApplication).Name) Then Return Forms.ModelListForm.MandatoryMessage("@General_Name")
+            Return Nothing
+        End Function
+
+        Protected Overrides Sub SaveRecord(record As Object)
+            DirectCast(record, Fundamentals.Model.API.APIApplication).Save()
         End Sub
     End Class
 End Namespace
@@ -360,12 +614,26 @@ Namespace UserInterface.PropertyChangeRule
 End Namespace
 
 Namespace UserInterface.Search
-    ''' <summary>The search templates: the model of this version holds none, so the list is empty.</summary>
+    ''' <summary>The search templates (the saved search criteria of the template types): their names and whether they are shared.</summary>
     Public Class SearchTemplateForm
         Inherits Forms.ModelListForm
 
         Public Sub New()
-            MyBase.New("@General_SearchTemplates", Nothing)
+            MyBase.New("@General_SearchTemplates", Function(p) New Fundamentals.Enums.SearchCriteriaType() {Fundamentals.Enums.SearchCriteriaType.FileSearchTemplate,
+                                                           Fundamentals.Enums.SearchCriteriaType.DocumentSearchTemplate, Fundamentals.Enums.SearchCriteriaType.FolderSearchTemplate,
+                                                           Fundamentals.Enums.SearchCriteriaType.OUFolderSearchTemplate, Fundamentals.Enums.SearchCriteriaType.CommonSearchTemplate} _
+                                                       .SelectMany(Function(t) Fundamentals.Model.SearchCriteria.LoadByType(p, t)).ToList())
+            ShowColumns(Of Fundamentals.Model.SearchCriteria)("Name", "SearchCriteriaType", "Shared")
+            AllowEditing(False, "Name", "Shared")
+        End Sub
+
+        Protected Overrides Function CheckRecord(record As Object) As String
+            If String.IsNullOrWhiteSpace(DirectCast(record, Fundamentals.Model.SearchCriteria).Name) Then Return Forms.ModelListForm.MandatoryMessage("@General_Name")
+            Return Nothing
+        End Function
+
+        Protected Overrides Sub SaveRecord(record As Object)
+            DirectCast(record, Fundamentals.Model.SearchCriteria).Save()
         End Sub
     End Class
 End Namespace
@@ -378,6 +646,27 @@ Namespace UserInterface.ContextMenu
         Public Sub New(tableId As Fundamentals.Enums.TableId)
             MyBase.New("@General_ContextMenu", Function(p) Fundamentals.Model.Menu.UserDefinedMenu.LoadByType(p, If(tableId = Fundamentals.Enums.TableId.Document,
                                                                                                                   Fundamentals.Enums.UserDefinedMenuType.DocumentMenu, Fundamentals.Enums.UserDefinedMenuType.FileMenu)))
+            MenuType = If(tableId = Fundamentals.Enums.TableId.Document, Fundamentals.Enums.UserDefinedMenuType.DocumentMenu, Fundamentals.Enums.UserDefinedMenuType.FileMenu)
+            ShowColumns(Of Fundamentals.Model.Menu.UserDefinedMenu)("Title")
+            AllowEditing(True, "Title")
+        End Sub
+
+        ''' <summary>The kind of menus the editor lists and adds.</summary>
+        Public ReadOnly Property MenuType As Fundamentals.Enums.UserDefinedMenuType
+
+        Protected Overrides Function NewRecord(provider As Fundamentals.Model.Provider) As Object
+            Dim menu As Fundamentals.Model.Menu.UserDefinedMenu = Fundamentals.Model.Menu.UserDefinedMenu.Create(provider)
+            menu.Type = MenuType
+            Return menu
+        End Function
+
+        Protected Overrides Function CheckRecord(record As Object) As String
+            If String.IsNullOrWhiteSpace(DirectCast(record, Fundamentals.Model.Menu.UserDefinedMenu).Title) Then Return Forms.ModelListForm.MandatoryMessage("@General_Name")
+            Return Nothing
+        End Function
+
+        Protected Overrides Sub SaveRecord(record As Object)
+            Fundamentals.Model.Menu.UserDefinedMenu.Save(Provider, DirectCast(record, Fundamentals.Model.Menu.UserDefinedMenu))
         End Sub
     End Class
 End Namespace
@@ -405,12 +694,113 @@ Namespace UserInterface.DocumentVersion
 End Namespace
 
 Namespace UserInterface.User
-    ''' <summary>The blocked users.</summary>
+    ''' <summary>The blocked users: clearing Blocked and saving lets the user sign in again.</summary>
     Public Class BlockedUsersForm
         Inherits Forms.ModelListForm
 
         Public Sub New()
             MyBase.New("@General_BlockedUsers", Function(p) Fundamentals.Model.Users.User.LoadAll(p).Where(Function(u) u.Blocked).ToList())
+            ShowColumns(Of Fundamentals.Model.Users.User)("Account", "UserName", "Blocked")
+            AllowEditing(False, "Blocked")
+        End Sub
+
+        Protected Overrides Sub SaveRecord(record As Object)
+            DirectCast(record, Fundamentals.Model.Users.User).Save()
+        End Sub
+    End Class
+End Namespace
+
+Namespace UserInterface.User
+    ''' <summary>The users: their accounts, names and places in the organisation; New adds a user.</summary>
+    Public Class UsersForm
+        Inherits Forms.ModelListForm
+
+        Public Sub New()
+            MyBase.New("@Users_Users", Function(p) Fundamentals.Model.Users.User.LoadAll(p))
+            ShowColumns(Of Fundamentals.Model.Users.User)("Account", "UserName", "FirstName", "LastName", "Initials", "Title", "Department", "Company", "Disabled")
+            AllowEditing(True, "Account", "UserName", "FirstName", "LastName", "Initials", "Title", "Department", "Company", "Disabled")
+        End Sub
+
+        Protected Overrides Function NewRecord(provider As Fundamentals.Model.Provider) As Object
+            Return Fundamentals.Model.Users.User.Create(provider)
+        End Function
+
+        Protected Overrides Function CheckRecord(record As Object) As String
+            If String.IsNullOrWhiteSpace(DirectCast(record, Fundamentals.Model.Users.User).Account) Then Return MandatoryMessage("@General_Account")
+            Return Nothing
+        End Function
+
+        Protected Overrides Sub SaveRecord(record As Object)
+            DirectCast(record, Fundamentals.Model.Users.User).Save()
+        End Sub
+    End Class
+End Namespace
+
+Namespace UserInterface.OU
+    ''' <summary>
+    ''' The organisational units, level by level from the top; New adds a unit under the selected
+    ''' one (at the top where none is selected).
+    ''' </summary>
+    Public Class OrganizationalUnitsForm
+        Inherits Forms.ModelListForm
+
+        Public Sub New()
+            MyBase.New("@OrganizationalUnit", AddressOf LoadAllLevels)
+            ShowColumns(Of Fundamentals.Model.OrganizationalUnit)("Name", "Description", "Path")
+            AllowEditing(True, "Name", "Description")
+        End Sub
+
+        Private Shared Function LoadAllLevels(provider As Fundamentals.Model.Provider) As IEnumerable
+            Dim result As New List(Of Fundamentals.Model.OrganizationalUnit)
+            Dim level As IEnumerable(Of Fundamentals.Model.OrganizationalUnit) = Fundamentals.Model.OrganizationalUnit.LoadLevel(provider, 0, True)
+            While level IsNot Nothing AndAlso level.Any()
+                result.AddRange(level)
+                level = level.SelectMany(Function(unit) If(Fundamentals.Model.OrganizationalUnit.LoadLevel(provider, unit.OrganizationalUnitId, True),
+                                                           New Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.OrganizationalUnit))).ToList()
+            End While
+            Return result
+        End Function
+
+        Protected Overrides Function NewRecord(provider As Fundamentals.Model.Provider) As Object
+            Dim unit As Fundamentals.Model.OrganizationalUnit = Fundamentals.Model.OrganizationalUnit.Create(provider)
+            Dim parent As Fundamentals.Model.OrganizationalUnit = TryCast(SelectedRecord, Fundamentals.Model.OrganizationalUnit)
+            If parent IsNot Nothing Then unit.ParentId = parent.OrganizationalUnitId
+            Return unit
+        End Function
+
+        Protected Overrides Function CheckRecord(record As Object) As String
+            If String.IsNullOrWhiteSpace(DirectCast(record, Fundamentals.Model.OrganizationalUnit).Name) Then Return MandatoryMessage("@General_Name")
+            Return Nothing
+        End Function
+
+        Protected Overrides Sub SaveRecord(record As Object)
+            DirectCast(record, Fundamentals.Model.OrganizationalUnit).Save()
+        End Sub
+    End Class
+End Namespace
+
+Namespace UserInterface.Forms
+    ''' <summary>The document types: their names, the pattern new documents are named by and whether merge is off.</summary>
+    Public Class DocumentTypesForm
+        Inherits Forms.ModelListForm
+
+        Public Sub New()
+            MyBase.New("@General_DocumentType", Function(p) Fundamentals.Model.DocumentType.LoadAll(p))
+            ShowColumns(Of Fundamentals.Model.DocumentType)("Name", "DefaultNameFormat", "DisableMerge")
+            AllowEditing(True, "Name", "DefaultNameFormat", "DisableMerge")
+        End Sub
+
+        Protected Overrides Function NewRecord(provider As Fundamentals.Model.Provider) As Object
+            Return Fundamentals.Model.DocumentType.Create(provider)
+        End Function
+
+        Protected Overrides Function CheckRecord(record As Object) As String
+            If String.IsNullOrWhiteSpace(DirectCast(record, Fundamentals.Model.DocumentType).Name) Then Return MandatoryMessage("@General_Name")
+            Return Nothing
+        End Function
+
+        Protected Overrides Sub SaveRecord(record As Object)
+            DirectCast(record, Fundamentals.Model.DocumentType).Save()
         End Sub
     End Class
 End Namespace

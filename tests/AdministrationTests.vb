@@ -1,0 +1,181 @@
+' The client's administration panel and the current user's own forms (issue 21), behind the licence
+' checks, signed in as demo (an administrator in the stand-in's data): each test runs one job in the
+' client's own process (ExplorerTry.RunInOwnProcess), working the main window's own buttons, and then
+' reads what the job printed and what the stand-in saved in its data file.
+Public Class AdministrationTests
+
+    Private Shared Function RunJob(job As String, ByRef data As XDocument) As String
+        Dim port = ServerStandIn.FreePort()
+        Dim dataFile = ServerStandIn.CopyData()
+        Dim server = ServerStandIn.Start(port, dataFile, ServerStandIn.LogTo("AdministrationTests.server.log"))
+        Try
+            Dim output = ExplorerTry.RunInOwnProcess(port, job)
+            data = XDocument.Load(dataFile)
+            Return output
+        Finally
+            If Not server.HasExited Then server.Kill()
+        End Try
+    End Function
+
+    Private Shared Function Records(data As XDocument, name As String) As IEnumerable(Of XElement)
+        Return data.Root.Element("records").Elements(name)
+    End Function
+
+    <Fact>
+    Public Sub SetUp_ListsUsersUnitsAndDocumentTypesSavesNewOnesAndRefusesAUserWithoutAccount()
+        Dim data As XDocument = Nothing
+        Dim output = RunJob("SetUp", data)
+        Assert.Contains("users: demo | second | former", output)
+        Assert.Contains("message: @General_FieldIsMandatory" & vbLf, output)
+        Assert.Contains("users after save: demo | second | former | clerk", output)
+        Assert.Contains("units after save: Example Ltd | Legal | Finance | Archive", output)
+        Assert.Contains("document types after save: General document | Invoice", output)
+        Dim clerk = data.Root.Element("users").Elements("account").Select(Function(a) a.Element("User")).Single(Function(u) CStr(u.Attribute("account")) = "clerk")
+        Assert.Equal("New Clerk", CStr(clerk.Attribute("userName")))
+        Dim archive = Records(data, "OrganizationalUnit").Single(Function(r) CStr(r.Attribute("name")) = "Archive")
+        Assert.Equal("1", CStr(archive.Attribute("parentId")))
+        Assert.Contains(data.Root.Element("nodes").Elements("OU"), Function(n) CStr(n.Attribute("name")) = "Archive" AndAlso CStr(n.Attribute("parent")) = "1")
+        Assert.Contains(Records(data, "DocumentType"), Function(r) CStr(r.Attribute("name")) = "Invoice")
+    End Sub
+
+    <Fact>
+    Public Sub Currencies_ListsTheStoredOnesRefusesOneWithoutACodeAndSavesItWithOne()
+        Dim data As XDocument = Nothing
+        Dim output = RunJob("Currencies", data)
+        Assert.Contains("currencies: DKK Danish krone | EUR Euro", output)
+        Assert.Contains("message: @General_FieldIsMandatory" & vbLf, output)
+        Assert.Contains("currencies after save: DKK Danish krone | EUR Euro | SEK Swedish krona", output)
+        Assert.Contains(Records(data, "Currency"), Function(r) CStr(r.Attribute("currencyCode")) = "SEK" AndAlso CStr(r.Attribute("currencyId")) = "3")
+    End Sub
+End Class
+
+''' <summary>
+''' What the administration jobs share: the panel's buttons, the list windows' grids and buttons, and
+''' the message box a job waits for. Everything on a form runs on its UI thread.
+''' </summary>
+Public Module AdministrationTry
+
+    Private ReadOnly Flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
+
+    ''' <summary>Clicks the administration panel's button (it opens a modal window: the click is posted).</summary>
+    Public Sub ClickPanelButton(explorer As Windows.Forms.Form, buttonName As String)
+        Dim panel As Object = explorer.GetType().GetProperty("AdministrationPanel", Flags).GetValue(explorer)
+        Dim button = CType(panel.GetType().GetProperty(buttonName, Flags).GetValue(panel), DevComponents.DotNetBar.ButtonItem)
+        If Not CBool(explorer.Invoke(New Func(Of Boolean)(Function() button.Visible))) Then Console.WriteLine("hidden: " & buttonName)
+        explorer.BeginInvoke(New Windows.Forms.MethodInvoker(Sub() button.RaiseClick()))
+    End Sub
+
+    Public Function OnUi(Of T)(form As Windows.Forms.Control, work As Func(Of T)) As T
+        Return CType(form.Invoke(work), T)
+    End Function
+
+    Public Sub OnUi(form As Windows.Forms.Control, work As Action)
+        form.Invoke(work)
+    End Sub
+
+    Public Function Grid(form As Windows.Forms.Form) As Windows.Forms.DataGridView
+        Return CType(form.GetType().GetField("Grid", Flags).GetValue(form), Windows.Forms.DataGridView)
+    End Function
+
+    ''' <summary>The values of the row's named cells, joined by a blank, a row each.</summary>
+    Public Function Rows(form As Windows.Forms.Form, ParamArray columns As String()) As String
+        Return OnUi(form, Function() String.Join(" | ", Grid(form).Rows.Cast(Of Windows.Forms.DataGridViewRow)().
+            Select(Function(r) String.Join(" ", columns.Select(Function(c) Convert.ToString(r.Cells(c).Value)))).ToArray()))
+    End Function
+
+    ''' <summary>Types value into the named cell of the row, as the user does.</summary>
+    Public Sub SetCell(form As Windows.Forms.Form, row As Integer, column As String, value As Object)
+        OnUi(form, Sub()
+                       Dim cell = Grid(form).Rows(row).Cells(column)
+                       Grid(form).CurrentCell = cell
+                       cell.Value = value
+                   End Sub)
+    End Sub
+
+    ''' <summary>Clicks the form's button labelled text (posted: it may open a message box).</summary>
+    Public Sub ClickButton(form As Windows.Forms.Form, text As String)
+        Dim button = OnUi(form, Function() AllControls(form).OfType(Of Windows.Forms.Button)().First(Function(b) b.Text = text))
+        form.BeginInvoke(New Windows.Forms.MethodInvoker(Sub() button.PerformClick()))
+    End Sub
+
+    Public Function AllControls(control As Windows.Forms.Control) As IEnumerable(Of Windows.Forms.Control)
+        Return control.Controls.Cast(Of Windows.Forms.Control)().SelectMany(Function(c) {c}.Concat(AllControls(c))).ToList()
+    End Function
+
+    ''' <summary>Waits for a message box, prints its text ("message: ...") and closes it.</summary>
+    Public Sub PrintMessage()
+        Dim box = ExplorerTry.WaitForForm("MessageBoxForm")
+        Console.WriteLine("message: " & CStr(box.GetType().GetField("msgbox_text", Flags).GetValue(box)))
+        OnUi(box, Sub() box.Close())
+    End Sub
+
+    ''' <summary>Waits until the work on the form's thread has run (the clicks posted before it are done).</summary>
+    Public Sub Settle(form As Windows.Forms.Form)
+        OnUi(form, Sub() Windows.Forms.Application.DoEvents())
+        Threading.Thread.Sleep(500)
+    End Sub
+End Module
+
+''' <summary>
+''' Set-up: the administration window's users (a new user saved without an account is refused, then
+''' saved with one), organisational units (a new unit under the first) and document types (a new one).
+''' </summary>
+Public Module SetUpTry
+    Public Sub Run(explorer As Windows.Forms.Form)
+        ClickPanelButton(explorer, "SetUpButtonItem")
+        Dim window = ExplorerTry.WaitForForm("AdministrationExplorer")
+        Dim users = ExplorerTry.WaitForForm("UsersForm")
+        Settle(users)
+        Console.WriteLine("users: " & Rows(users, "Account"))
+        ClickButton(users, "@General_New")
+        Settle(users)
+        ClickButton(users, "@General_Save")
+        PrintMessage()
+        SetCell(users, 3, "Account", "clerk")
+        SetCell(users, 3, "UserName", "New Clerk")
+        ClickButton(users, "@General_Save")
+        Settle(users)
+        Console.WriteLine("users after save: " & Rows(users, "Account"))
+
+        Dim tabs = CType(window.GetType().GetField("AdministrationTabControl", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public).GetValue(window), DevComponents.DotNetBar.TabControl)
+        OnUi(window, Sub() tabs.SelectedTab = tabs.Tabs.Cast(Of DevComponents.DotNetBar.TabItem)().First(Function(t) t.Name = "OrganizationalUnits"))
+        Dim units = ExplorerTry.WaitForForm("OrganizationalUnitsForm")
+        Settle(units)
+        OnUi(units, Sub() Grid(units).CurrentCell = Grid(units).Rows(0).Cells("Name"))
+        ClickButton(units, "@General_New")
+        Settle(units)
+        SetCell(units, 3, "Name", "Archive")
+        ClickButton(units, "@General_Save")
+        Settle(units)
+        Console.WriteLine("units after save: " & Rows(units, "Name"))
+
+        OnUi(window, Sub() tabs.SelectedTab = tabs.Tabs.Cast(Of DevComponents.DotNetBar.TabItem)().First(Function(t) t.Name = "DocumentTypes"))
+        Dim types = ExplorerTry.WaitForForm("DocumentTypesForm")
+        Settle(types)
+        ClickButton(types, "@General_New")
+        Settle(types)
+        SetCell(types, 1, "Name", "Invoice")
+        ClickButton(types, "@General_Save")
+        Settle(types)
+        Console.WriteLine("document types after save: " & Rows(types, "Name"))
+    End Sub
+End Module
+
+''' <summary>The currency manager: a new currency saved without a code is refused, then saved with one.</summary>
+Public Module CurrenciesTry
+    Public Sub Run(explorer As Windows.Forms.Form)
+        ClickPanelButton(explorer, "CurrencyManagerButtonItem")
+        Dim form = ExplorerTry.WaitForForm("CurrencyManagerForm")
+        Settle(form)
+        Console.WriteLine("currencies: " & Rows(form, "CurrencyCode", "CurrencyName"))
+        ClickButton(form, "@General_New")
+        Settle(form)
+        SetCell(form, 2, "CurrencyName", "Swedish krona")
+        ClickButton(form, "@General_Save")
+        PrintMessage()
+        SetCell(form, 2, "CurrencyCode", "SEK")
+        ClickButton(form, "@General_Save")
+        Settle(form)
+        Console.WriteLine("currencies after save: " & Rows(form, "CurrencyCode", "CurrencyName"))
+    End Sub
+End Module
