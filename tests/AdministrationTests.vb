@@ -47,6 +47,15 @@ Public Class AdministrationTests
         Assert.Contains("currencies after save: DKK Danish krone | EUR Euro | SEK Swedish krona", output)
         Assert.Contains(Records(data, "Currency"), Function(r) CStr(r.Attribute("currencyCode")) = "SEK" AndAlso CStr(r.Attribute("currencyId")) = "3")
     End Sub
+    <Fact>
+    Public Sub Settings_ShowsATypedSettingWithoutStoredValueAndSavesTheValueTheUserGivesIt()
+        Dim data As XDocument = Nothing
+        Dim output = RunJob("Settings", data)
+        Assert.Contains("CVR_User_Name: (empty)", output)
+        Assert.Contains("CVR_User_Name after reopening: registry-user", output)
+        Dim stored = data.Root.Element("settings").Elements("Value").Single(Function(v) CStr(v.Attribute("setting")) = "704")
+        Assert.Equal("registry-user", CStr(stored.Attribute("value")))
+    End Sub
 End Class
 
 ''' <summary>
@@ -79,7 +88,7 @@ Public Module AdministrationTry
 
     ''' <summary>The values of the row's named cells, joined by a blank, a row each.</summary>
     Public Function Rows(form As Windows.Forms.Form, ParamArray columns As String()) As String
-        Return OnUi(form, Function() String.Join(" | ", Grid(form).Rows.Cast(Of Windows.Forms.DataGridViewRow)().
+        Return OnUi(form, Function() String.Join(" | ", Enumerable.Range(0, Grid(form).Rows.Count).Select(Function(i) Grid(form).Rows(i)).
             Select(Function(r) String.Join(" ", columns.Select(Function(c) Convert.ToString(r.Cells(c).Value)))).ToArray()))
     End Function
 
@@ -178,4 +187,34 @@ Public Module CurrenciesTry
         Settle(form)
         Console.WriteLine("currencies after save: " & Rows(form, "CurrencyCode", "CurrencyName"))
     End Sub
+End Module
+
+''' <summary>
+''' The settings window: the CVR register's account (704), stored nowhere, shows its type's default;
+''' the value typed into it is saved, and shown again when the window is opened anew.
+''' </summary>
+Public Module SettingsTry
+    Public Sub Run(explorer As Windows.Forms.Form)
+        ClickPanelButton(explorer, "SettingsButtonItem")
+        Dim form = ExplorerTry.WaitForForm("SettingExplorer")
+        Settle(form)
+        Console.WriteLine("CVR_User_Name: " & If(SettingValue(form), "(empty)"))
+        Dim grid = CType(form.GetType().GetField("_Grid", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(form), Windows.Forms.DataGridView)
+        OnUi(form, Sub() SettingRow(grid).Cells("Value").Value = "registry-user")
+        OnUi(form, Sub() form.Close())
+        ClickPanelButton(explorer, "SettingsButtonItem")
+        form = ExplorerTry.WaitForForm("SettingExplorer")
+        Settle(form)
+        Console.WriteLine("CVR_User_Name after reopening: " & If(SettingValue(form), "(empty)"))
+    End Sub
+
+    Private Function SettingRow(grid As Windows.Forms.DataGridView) As Windows.Forms.DataGridViewRow
+        Return Enumerable.Range(0, grid.Rows.Count).Select(Function(i) grid.Rows(i)).First(Function(r) CStr(r.Cells("Setting").Value) = "CVR_User_Name")
+    End Function
+
+    Private Function SettingValue(form As Windows.Forms.Form) As String
+        Dim grid = CType(form.GetType().GetField("_Grid", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(form), Windows.Forms.DataGridView)
+        Dim value = OnUi(form, Function() CStr(SettingRow(grid).Cells("Value").Value))
+        Return If(String.IsNullOrEmpty(value), Nothing, value)
+    End Function
 End Module

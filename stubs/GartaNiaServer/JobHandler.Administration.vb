@@ -2,10 +2,10 @@
 ' send (the administration panel of the main window and its set-up window): the users and the
 ' organisational units, the document types, currencies, labels, user-defined menus, reports,
 ' webhooks, API applications, the mappings of cases to archives, the search templates, the mobile
-' devices signed in, the action, search and permission logs, and the log entries the client's forms
-' write. Each list is read from the records of the data file in the element form the client's model
-' writes, and what the client saves is written back in that form (a record with id 0 gets the next
-' free id).
+' devices signed in, the action, search and permission logs, the log entries the client's forms
+' write, and the user's preferences the main window saves before it opens the settings. Each list
+' is read from the records of the data file in the element form the client's model writes, and
+' what the client saves is written back in that form (a record with id 0 gets the next free id).
 Partial Public Class JobHandler
 
     ''' <summary>
@@ -76,6 +76,11 @@ Partial Public Class JobHandler
                 Return ListAnswer(_Data.Records("SearchLogItem"))
             Case "PermissionLogLoadPermissionLog"
                 Return ListAnswer(_Data.Records("PermissionLogEntry"))
+            Case "Save_PreferencesPerUser"
+                ' Preferences of every type are kept as UserPreferences records (as the loading jobs read them).
+                Dim preference As XElement = FirstObject(P_(p, "preference"))
+                preference.Name = "UserPreferences"
+                Return StoreRecord(preference, "id").ToString()
         End Select
         Return Nothing
     End Function

@@ -195,7 +195,8 @@ Partial Public Class JobHandler
             Case "User_Save", "OrganizationalUnitLoadLevel", "OrganizationalUnitSave", "DocumentType_Save", "Currency_Command_LoadAll", "Currency_Command_Save",
                  "LocalizationLabelSaveAllManualLabel", "LocalizationLabelSaveByAlias", "UserDefinedMenu_LoadByType", "UserDefinedMenu_Save",
                  "LoadAllReports", "SaveReport", "WebHook_Save", "APIApplication_Save", "LoadAllCaseArchiveMappings", "SaveCaseArchiveMapping",
-                 "SearchCriteria_Save", "UserMobile_LoadAll", "UserMobile_Expire", "LoadLog", "SaveLog", "Log_Search_LoadLog", "PermissionLogLoadPermissionLog"
+                 "SearchCriteria_Save", "UserMobile_LoadAll", "UserMobile_Expire", "LoadLog", "SaveLog", "Log_Search_LoadLog", "PermissionLogLoadPermissionLog",
+                 "Save_PreferencesPerUser"
                 Return RunAdministrationJob(name, p, caller)
 
             ' ---- what the user may do on a record (JobHandler.Permission.vb) ----

@@ -66,7 +66,7 @@ Namespace UserInterface.Forms
             _Grid.Columns.Add(New DataGridViewTextBoxColumn() With {.Name = "Setting", .HeaderText = Client.Label.GetLabel("@General_Name"), .ReadOnly = True, .Width = 260})
             _Grid.Columns.Add(New DataGridViewTextBoxColumn() With {.Name = "Value", .HeaderText = Client.Label.GetLabel("@General_Value"), .AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill})
             Controls.Add(_Grid)
-            AddHandler _Grid.CellEndEdit, AddressOf SaveEditedValue
+            AddHandler _Grid.CellValueChanged, AddressOf SaveEditedValue
         End Sub
 
         Protected Overrides Sub OnLoad(e As EventArgs)
@@ -93,6 +93,7 @@ Namespace UserInterface.Forms
         End Sub
 
         Private Sub SaveEditedValue(sender As Object, e As DataGridViewCellEventArgs)
+            If e.RowIndex < 0 Then Return
             Dim row As DataGridViewRow = _Grid.Rows(e.RowIndex)
             Dim value As Fundamentals.Model.Setting.Value = TryCast(row.Tag, Fundamentals.Model.Setting.Value)
             If value Is Nothing Then Return
