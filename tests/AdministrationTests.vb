@@ -56,6 +56,59 @@ Public Class AdministrationTests
         Dim stored = data.Root.Element("settings").Elements("Value").Single(Function(v) CStr(v.Attribute("setting")) = "704")
         Assert.Equal("registry-user", CStr(stored.Attribute("value")))
     End Sub
+    <Fact>
+    Public Sub Labels_ShowsTheTextsOfEachLabelAndSavesTheCustomTextTheUserGives()
+        Dim data As XDocument = Nothing
+        Dim output = RunJob("Labels", data)
+        Assert.Contains("labels: @General_Currencies Valutaer | @Currency_CurrencyCode Valutakode", output)
+        Assert.Contains("labels after save: @General_Currencies Valutaer Møntsorter | @Currency_CurrencyCode Valutakode", output)
+        Dim label = Records(data, "Label").Single(Function(r) CStr(r.Attribute("alias")) = "@General_Currencies")
+        Assert.Contains(label.Descendants("CustomLabelItem"), Function(i) CStr(i.Attribute("text")) = "Møntsorter" AndAlso CStr(i.Attribute("language")) = "1")
+    End Sub
+
+    <Fact>
+    Public Sub MenusAndReports_ListTheirRecordsAndSaveWhatTheUserChangesOrAdds()
+        Dim data As XDocument = Nothing
+        Dim output = RunJob("MenusAndReports", data)
+        Assert.Contains("menus: Document tools DocumentMenu | File tools FileMenu", output)
+        Assert.Contains("document context menus after save: Document tools | Send to archive", output)
+        Assert.Contains("file context menus: File tools", output)
+        Assert.Contains("reports after save: Documents per file (monthly) True", output)
+        Assert.Contains(Records(data, "UserDefinedMenu"), Function(r) CStr(r.Attribute("title")) = "Send to archive" AndAlso CStr(r.Attribute("type")) = "0")
+        Assert.Contains(Records(data, "Report"), Function(r) CStr(r.Attribute("reportName")) = "Documents per file (monthly)")
+    End Sub
+
+    <Fact>
+    Public Sub ConnectionsAndIntegrations_ListTheirRecordsAndSaveWhatTheUserChangesOrAdds()
+        Dim data As XDocument = Nothing
+        Dim output = RunJob("Integrations", data)
+        Assert.Contains("database connections after save: Invoices 127.0.0.1 | Customers 127.0.0.1 | Archive db 127.0.0.1", output)
+        Assert.Contains("message: @General_FieldIsMandatory" & vbLf, output)
+        Assert.Contains("API applications after save: Intranet True | Portal True", output)
+        Assert.Contains("webhooks after save: Document created http://127.0.0.1/hooks/new-document", output)
+        Assert.Contains("archive mappings after save: Closed files | Old cases", output)
+        Assert.Contains("search templates after save: Contracts of this year", output)
+        Assert.Contains(Records(data, "DatabaseConnection"), Function(r) CStr(r.Attribute("name")) = "Archive db")
+        Assert.False(String.IsNullOrEmpty(CStr(Records(data, "APIApplication").Single(Function(r) CStr(r.Attribute("name")) = "Portal").Attribute("apiKey"))))
+        Assert.Contains(Records(data, "WebHook"), Function(r) CStr(r.Attribute("url")) = "http://127.0.0.1/hooks/new-document")
+        Assert.Contains(Records(data, "CaseArchiveMapping"), Function(r) CStr(r.Attribute("name")) = "Old cases")
+        Assert.Contains(Records(data, "SearchCriteria"), Function(r) CStr(r.Attribute("name")) = "Contracts of this year")
+    End Sub
+
+    <Fact>
+    Public Sub LogsUsersAndLicence_ShowTheirRecordsUnblockAUserSignOutADeviceAndListTheLicencesModules()
+        Dim data As XDocument = Nothing
+        Dim output = RunJob("LogsAndUsers", data)
+        Assert.Contains("log: Demo User Lease agreement", output)
+        Assert.Contains("search log: Demo User lease 2", output)
+        Assert.Contains("permission log: Demo User Demo User Case handler", output)
+        Assert.Contains("blocked users: former", output)
+        Assert.Contains("blocked users after save: " & vbLf, output)
+        Assert.Contains("mobile devices: demo phone-demo", output)
+        Assert.Contains("mobile devices after delete: " & vbLf, output)
+        Assert.Contains("licence modules: Concurrent users 5 | External users 5 |", output)
+        Assert.Equal("0", CStr(data.Root.Element("users").Elements("account").Select(Function(a) a.Element("User")).Single(Function(u) CStr(u.Attribute("account")) = "former").Attribute("blocked")).Replace("False", "0"))
+    End Sub
 End Class
 
 ''' <summary>
@@ -118,10 +171,16 @@ Public Module AdministrationTry
         OnUi(box, Sub() box.Close())
     End Sub
 
-    ''' <summary>Waits until the work on the form's thread has run (the clicks posted before it are done).</summary>
+    ''' <summary>
+    ''' Waits until the work on the form's thread has run (the clicks posted before it are done) and,
+    ''' for a list window, until its list shows (a window loads its list as it opens).
+    ''' </summary>
     Public Sub Settle(form As Windows.Forms.Form)
-        OnUi(form, Sub() Windows.Forms.Application.DoEvents())
-        Threading.Thread.Sleep(500)
+        Dim stopAt = DateTime.Now.AddSeconds(15)
+        Do
+            OnUi(form, Sub() Windows.Forms.Application.DoEvents())
+            Threading.Thread.Sleep(500)
+        Loop While form.GetType().GetField("Grid", Flags) IsNot Nothing AndAlso OnUi(form, Function() Grid(form).Rows.Count) = 0 AndAlso DateTime.Now < stopAt
     End Sub
 End Module
 
@@ -217,4 +276,163 @@ Public Module SettingsTry
         Dim value = OnUi(form, Function() CStr(SettingRow(grid).Cells("Value").Value))
         Return If(String.IsNullOrEmpty(value), Nothing, value)
     End Function
+End Module
+
+''' <summary>The label editor: the custom text given to a label in the user's language is saved with the label.</summary>
+Public Module LabelsTry
+    Public Sub Run(explorer As Windows.Forms.Form)
+        ClickPanelButton(explorer, "LabeEditButtonItem")
+        Dim form = ExplorerTry.WaitForForm("LabelEditForm")
+        Settle(form)
+        Console.WriteLine("labels: " & Rows(form, "Alias", "OriginalText", "CustomText").Replace("  ", " ").Replace(" |", " |").TrimEnd())
+        SetCell(form, 0, "CustomText", "Møntsorter")
+        ClickButton(form, "@General_Save")
+        Settle(form)
+        Console.WriteLine("labels after save: " & Rows(form, "Alias", "OriginalText", "CustomText").Replace("  ", " ").TrimEnd())
+    End Sub
+End Module
+
+''' <summary>The menu builder, the context-menu editors of documents and files and the report manager.</summary>
+Public Module MenusAndReportsTry
+    Public Sub Run(explorer As Windows.Forms.Form)
+        ClickPanelButton(explorer, "MenuBuilderButtonItem")
+        Dim form = ExplorerTry.WaitForForm("MenuBuilder")
+        Settle(form)
+        Console.WriteLine("menus: " & Rows(form, "Title", "Type"))
+        OnUi(form, Sub() form.Close())
+
+        ClickPanelButton(explorer, "DocumentContextMenuEditorButtonItem")
+        form = ExplorerTry.WaitForForm("ContextMenuEditor")
+        Settle(form)
+        ClickButton(form, "@General_New")
+        Settle(form)
+        SetCell(form, 1, "Title", "Send to archive")
+        ClickButton(form, "@General_Save")
+        Settle(form)
+        Console.WriteLine("document context menus after save: " & Rows(form, "Title"))
+        OnUi(form, Sub() form.Close())
+
+        ClickPanelButton(explorer, "FileContextMenuEditorButtonItem")
+        form = ExplorerTry.WaitForForm("ContextMenuEditor")
+        Settle(form)
+        Console.WriteLine("file context menus: " & Rows(form, "Title"))
+        OnUi(form, Sub() form.Close())
+
+        ClickPanelButton(explorer, "ReportCenterButtonItem")
+        form = ExplorerTry.WaitForForm("ReportManager")
+        Settle(form)
+        SetCell(form, 0, "ReportName", "Documents per file (monthly)")
+        ClickButton(form, "@General_Save")
+        Settle(form)
+        Console.WriteLine("reports after save: " & Rows(form, "ReportName", "Active"))
+    End Sub
+End Module
+
+''' <summary>Database connections (a new one without a name is refused), API applications, webhooks, archive mappings and search templates.</summary>
+Public Module IntegrationsTry
+    Public Sub Run(explorer As Windows.Forms.Form)
+        ClickPanelButton(explorer, "DatabaseConnectionManagerButtonItem")
+        Dim form = ExplorerTry.WaitForForm("DatabaseConnectionManagerForm")
+        Settle(form)
+        ClickButton(form, "@General_New")
+        Settle(form)
+        SetCell(form, 2, "Server", "127.0.0.1")
+        ClickButton(form, "@General_Save")
+        PrintMessage()
+        SetCell(form, 2, "Name", "Archive db")
+        ClickButton(form, "@General_Save")
+        Settle(form)
+        Console.WriteLine("database connections after save: " & Rows(form, "Name", "Server"))
+        OnUi(form, Sub() form.Close())
+
+        ClickPanelButton(explorer, "APIManagerButtonItem")
+        form = ExplorerTry.WaitForForm("APIManagerForm")
+        Settle(form)
+        ClickButton(form, "@General_New")
+        Settle(form)
+        SetCell(form, 1, "Name", "Portal")
+        SetCell(form, 1, "IsActive", True)
+        ClickButton(form, "@General_Save")
+        Settle(form)
+        Console.WriteLine("API applications after save: " & Rows(form, "Name", "IsActive"))
+        OnUi(form, Sub() form.Close())
+
+        ClickPanelButton(explorer, "WebhooksManagerButtonItem")
+        form = ExplorerTry.WaitForForm("WebhooksManagerForm")
+        Settle(form)
+        SetCell(form, 0, "Url", "http://127.0.0.1/hooks/new-document")
+        ClickButton(form, "@General_Save")
+        Settle(form)
+        Console.WriteLine("webhooks after save: " & Rows(form, "Name", "Url"))
+        OnUi(form, Sub() form.Close())
+
+        ClickPanelButton(explorer, "ArchivingButtonItem")
+        form = ExplorerTry.WaitForForm("ArchivingManagerForm")
+        Settle(form)
+        ClickButton(form, "@General_New")
+        Settle(form)
+        SetCell(form, 1, "Name", "Old cases")
+        ClickButton(form, "@General_Save")
+        Settle(form)
+        Console.WriteLine("archive mappings after save: " & Rows(form, "Name"))
+        OnUi(form, Sub() form.Close())
+
+        ClickPanelButton(explorer, "SearchTemplateDesignerButtonItem")
+        form = ExplorerTry.WaitForForm("SearchTemplateForm")
+        Settle(form)
+        SetCell(form, 0, "Name", "Contracts of this year")
+        ClickButton(form, "@General_Save")
+        Settle(form)
+        Console.WriteLine("search templates after save: " & Rows(form, "Name"))
+    End Sub
+End Module
+
+''' <summary>The action, search and permission logs, the blocked users (one unblocked), the mobile devices (one signed out) and the licence's modules.</summary>
+Public Module LogsAndUsersTry
+    Public Sub Run(explorer As Windows.Forms.Form)
+        ClickPanelButton(explorer, "LogButtonItem")
+        Dim form = ExplorerTry.WaitForForm("Log")
+        Settle(form)
+        Console.WriteLine("log: " & Rows(form, "PerformedBy_DisplayName", "ItemName"))
+        OnUi(form, Sub() form.Close())
+
+        ClickPanelButton(explorer, "SearchLogButtonItem")
+        form = ExplorerTry.WaitForForm("SearchLog")
+        Settle(form)
+        Console.WriteLine("search log: " & Rows(form, "SearcherName", "Query", "NumberOfResults"))
+        OnUi(form, Sub() form.Close())
+
+        ClickPanelButton(explorer, "PermissionLogButtonItem")
+        form = ExplorerTry.WaitForForm("PermissionLog")
+        Settle(form)
+        Console.WriteLine("permission log: " & Rows(form, "PerformedBy_DisplayName", "Name", "Role"))
+        OnUi(form, Sub() form.Close())
+
+        ClickPanelButton(explorer, "BlockedUsersButtonItem")
+        form = ExplorerTry.WaitForForm("BlockedUsersForm")
+        Settle(form)
+        Console.WriteLine("blocked users: " & Rows(form, "Account"))
+        SetCell(form, 0, "Blocked", False)
+        ClickButton(form, "@General_Save")
+        Settle(form)
+        Console.WriteLine("blocked users after save: " & Rows(form, "Account"))
+        OnUi(form, Sub() form.Close())
+
+        ClickPanelButton(explorer, "ActiveMobileUsersButtonItem")
+        form = ExplorerTry.WaitForForm("ActiveMobileUsers")
+        Settle(form)
+        Console.WriteLine("mobile devices: " & Rows(form, "UserName", "DeviceId"))
+        OnUi(form, Sub() Grid(form).CurrentCell = Grid(form).Rows(0).Cells("UserName"))
+        ClickButton(form, "@General_Delete")
+        Settle(form)
+        Console.WriteLine("mobile devices after delete: " & Rows(form, "UserName", "DeviceId"))
+        OnUi(form, Sub() form.Close())
+
+        ClickPanelButton(explorer, "ManageModulesButtonItem")
+        ' No licence key was entered: the main window says so (its own message) before it shows the modules.
+        PrintMessage()
+        form = ExplorerTry.WaitForForm("LicenseModules")
+        Settle(form)
+        Console.WriteLine("licence modules: " & Rows(form, "Module", "Count"))
+    End Sub
 End Module

@@ -393,10 +393,19 @@ Namespace UserInterface.Forms
         Inherits ModelListForm
 
         Public Sub New()
-            MyBase.New("@General_Labels", Function(p) Fundamentals.Model.Localization.Label.LoadAll(p))
+            MyBase.New("@General_Labels", AddressOf LoadLabels)
             ShowColumns(Of Fundamentals.Model.Localization.Label)("Alias", "OriginalText", "CustomText")
             AllowEditing(False, "CustomText")
         End Sub
+
+        ''' <summary>The labels, each showing (and taking) its texts in the language of the user.</summary>
+        Private Shared Function LoadLabels(provider As Fundamentals.Model.Provider) As IEnumerable
+            Dim labels As Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.Localization.Label) = Fundamentals.Model.Localization.Label.LoadAll(provider)
+            For Each label As Fundamentals.Model.Localization.Label In labels
+                label.LanguageFilter = CType(provider.CurrentUser.Language, Fundamentals.Enums.Languages)
+            Next
+            Return labels
+        End Function
 
         Protected Overrides Sub SaveRecord(record As Object)
             DirectCast(record, Fundamentals.Model.Localization.Label).Save()
