@@ -109,6 +109,19 @@ Public Class AdministrationTests
         Assert.Contains("licence modules: Concurrent users 5 | External users 5 |", output)
         Assert.Equal("0", CStr(data.Root.Element("users").Elements("account").Select(Function(a) a.Element("User")).Single(Function(u) CStr(u.Attribute("account")) = "former").Attribute("blocked")).Replace("False", "0"))
     End Sub
+
+    <Fact>
+    Public Sub CurrentUser_SavesTheEmailAddressPictureAndHomeDirectoryTheBasicSettingsThenShow()
+        Dim data As XDocument = Nothing
+        Dim output = RunJob("CurrentUser", data)
+        Assert.Contains("basic settings after e-mail: Demo User demo@example.org", output)
+        Assert.Contains("basic settings picture after save: 72x72 of the saved picture", output)
+        Assert.Contains("home directory form closed: True", output)
+        Assert.Contains(Records(data, "EmailAddress"), Function(r) CStr(r.Attribute("address")) = "demo@example.org" AndAlso CStr(r.Attribute("tableId")) = "9" AndAlso CStr(r.Attribute("recordId")) = "1")
+        Dim picture = Records(data, "LinkedPicture").Single(Function(r) CStr(r.Attribute("tableId")) = "9" AndAlso CStr(r.Attribute("recordId")) = "1")
+        Assert.False(String.IsNullOrEmpty(CStr(picture.Attribute("thumbPicture"))))
+        Assert.Equal("/tmp/demo-home", CStr(data.Root.Element("users").Elements("account").Select(Function(a) a.Element("User")).Single(Function(u) CStr(u.Attribute("account")) = "demo").Attribute("homeDirectory")))
+    End Sub
 End Class
 
 ''' <summary>
@@ -434,5 +447,61 @@ Public Module LogsAndUsersTry
         form = ExplorerTry.WaitForForm("LicenseModules")
         Settle(form)
         Console.WriteLine("licence modules: " & Rows(form, "Module", "Count"))
+    End Sub
+End Module
+
+''' <summary>
+''' The current user's forms of the backstage: an e-mail address added as primary, a picture saved
+''' (the picture box given one, as the file dialog would) and a new home directory; the basic
+''' settings control shows the address and the picture's thumbnail afterwards.
+''' </summary>
+Public Module CurrentUserTry
+
+    Private ReadOnly Flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
+
+    Private Function Member(Of T)(owner As Object, name As String) As T
+        Return CType(owner.GetType().GetProperty(name, Flags).GetValue(owner), T)
+    End Function
+
+    Private Sub ClickItem(explorer As Windows.Forms.Form, name As String)
+        Dim item = Member(Of DevComponents.DotNetBar.BaseItem)(explorer, name)
+        explorer.BeginInvoke(New Windows.Forms.MethodInvoker(Sub() item.RaiseClick()))
+    End Sub
+
+    Public Sub Run(explorer As Windows.Forms.Form)
+        Dim basic = OnUi(explorer, Function() CType(Member(Of DevComponents.DotNetBar.ControlContainerItem)(explorer, "BasicSettingsControlContainer").Control, Windows.Forms.Control))
+
+        ClickItem(explorer, "EditEmailsLabelItem")
+        Dim emails = ExplorerTry.WaitForForm("EditCurrentUserEmailsForm")
+        OnUi(emails, Sub()
+                         Dim row = AllControls(emails).OfType(Of Windows.Forms.Panel)().Last(Function(p) p.Controls.OfType(Of Windows.Forms.TextBox)().Any())
+                         row.Controls.OfType(Of Windows.Forms.TextBox)().First().Text = "demo@example.org"
+                         row.Controls.OfType(Of Windows.Forms.RadioButton)().First().Checked = True
+                     End Sub)
+        emails.BeginInvoke(New Windows.Forms.MethodInvoker(Sub() Member(Of DevComponents.DotNetBar.ButtonItem)(emails, "SaveButtonItem").RaiseClick()))
+        Settle(explorer)
+        Console.WriteLine("basic settings after e-mail: " & OnUi(explorer, Function() Member(Of Windows.Forms.Control)(basic, "UserNameLabel").Text & " " & Member(Of Windows.Forms.Control)(basic, "UserEmailLabel").Text))
+
+        ClickItem(explorer, "ChangeCurrrentUserImageLabelItem")
+        Dim pictureForm = ExplorerTry.WaitForForm("EditCurrentUserPictureForm")
+        Dim editor = Member(Of Windows.Forms.Control)(pictureForm, "LinkedPictureEditor")
+        OnUi(pictureForm, Sub()
+                              Dim shown As New Drawing.Bitmap(120, 90)
+                              Using g = Drawing.Graphics.FromImage(shown)
+                                  g.Clear(Drawing.Color.SteelBlue)
+                              End Using
+                              CType(editor.GetType().GetField("_PictureBox", Flags).GetValue(editor), Windows.Forms.PictureBox).Image = shown
+                          End Sub)
+        ClickButton(pictureForm, "@General_Save")
+        Settle(explorer)
+        Dim thumb = OnUi(explorer, Function() Member(Of Drawing.Bitmap)(basic, "ThumbImage_72x72"))
+        Console.WriteLine("basic settings picture after save: " & If(thumb Is Nothing, "none", $"{thumb.Width}x{thumb.Height} of the saved picture"))
+
+        ClickItem(explorer, "EditHDLabelItem")
+        Dim home = ExplorerTry.WaitForForm("EditCurrentUserHDForm")
+        OnUi(home, Sub() Member(Of Windows.Forms.Control)(home, "NewHDTextBox").Text = "/tmp/demo-home")
+        home.BeginInvoke(New Windows.Forms.MethodInvoker(Sub() Member(Of DevComponents.DotNetBar.ButtonItem)(home, "SaveButtonItem").RaiseClick()))
+        Settle(explorer)
+        Console.WriteLine("home directory form closed: " & Not OnUi(explorer, Function() home.Visible))
     End Sub
 End Module

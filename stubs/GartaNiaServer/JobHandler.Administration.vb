@@ -3,7 +3,8 @@
 ' organisational units, the document types, currencies, labels, user-defined menus, reports,
 ' webhooks, API applications, the mappings of cases to archives, the search templates, the mobile
 ' devices signed in, the action, search and permission logs, the log entries the client's forms
-' write, and the user's preferences the main window saves before it opens the settings. Each list
+' write, the user's preferences the main window saves before it opens the settings, and the
+' current user's e-mail addresses and picture (the backstage's forms). Each list
 ' is read from the records of the data file in the element form the client's model writes, and
 ' what the client saves is written back in that form (a record with id 0 gets the next free id).
 Partial Public Class JobHandler
@@ -76,6 +77,41 @@ Partial Public Class JobHandler
                 Return ListAnswer(_Data.Records("SearchLogItem"))
             Case "PermissionLogLoadPermissionLog"
                 Return ListAnswer(_Data.Records("PermissionLogEntry"))
+            Case "EmailAddress_Model_LoadByParent"
+                Return ListAnswer(_Data.Records("EmailAddress").Where(Function(r) CStr(r.Attribute("tableId")) = P_(p, "tableId") AndAlso CStr(r.Attribute("recordId")) = P_(p, "recordId")))
+            Case "EmailAddress_Model_SaveList"
+                ' The record's addresses become those of the list (each new one under the next free id).
+                For Each old As XElement In _Data.Records("EmailAddress").Where(Function(r) CStr(r.Attribute("tableId")) = P_(p, "parentType") AndAlso CStr(r.Attribute("recordId")) = P_(p, "parentId")).ToList()
+                    old.Remove()
+                Next
+                For Each address As XElement In XElement.Parse(P_(p, "list")).Descendants("EmailAddress").ToList()
+                    address.SetAttributeValue("tableId", P_(p, "parentType"))
+                    address.SetAttributeValue("recordId", P_(p, "parentId"))
+                    StoreRecord(New XElement(address), "emailAddressId")
+                Next
+                _Data.Save()
+                Return String.Empty
+            Case "LoadLinkedPictureByRecordId"
+                Return ObjectAnswer(LinkedPictureOf(P_(p, "tableId"), P_(p, "recordId")))
+            Case "SaveLinkedPicture"
+                Return StoreRecord(FirstObject(P_(p, "linkedPicture")), "linkedPictureId").ToString()
+            Case "SaveThumbLinkedPicture"
+                ' The thumbnail (and the area it was cut from) of the picture with that id.
+                Dim thumb As XElement = FirstObject(P_(p, "linkedPicture"))
+                Dim picture As XElement = _Data.FindRecord("LinkedPicture", "linkedPictureId", CStr(thumb.Attribute("linkedPictureId")))
+                If picture Is Nothing Then Return "0"
+                For Each attribute As String In {"thumbPicture", "thumbLeft", "thumbTop", "thumbWidth", "thumbHeight"}
+                    picture.SetAttributeValue(attribute, CStr(thumb.Attribute(attribute)))
+                Next
+                _Data.Save()
+                Return CStr(picture.Attribute("linkedPictureId"))
+            Case "DeleteLinkedPictureByRecordId"
+                Dim picture As XElement = LinkedPictureOf(P_(p, "tableId"), P_(p, "recordId"))
+                If picture IsNot Nothing Then
+                    picture.Remove()
+                    _Data.Save()
+                End If
+                Return String.Empty
             Case "Save_PreferencesPerUser"
                 ' Preferences of every type are kept as UserPreferences records (as the loading jobs read them).
                 Dim preference As XElement = FirstObject(P_(p, "preference"))
@@ -103,6 +139,10 @@ Partial Public Class JobHandler
             _Data.Save()
         End If
         Return id
+    End Function
+
+    Private Function LinkedPictureOf(ByVal tableId As String, ByVal recordId As String) As XElement
+        Return _Data.Records("LinkedPicture").FirstOrDefault(Function(r) CStr(r.Attribute("tableId")) = tableId AndAlso CStr(r.Attribute("recordId")) = recordId)
     End Function
 
     ''' <summary>

@@ -268,7 +268,7 @@ Namespace UserInterface.User
             Get
                 Dim valid As Boolean = True
                 For Each row As System.Windows.Forms.Control In _Rows.Controls
-                    Dim box As System.Windows.Forms.TextBox = CType(row.Controls(0), System.Windows.Forms.TextBox)
+                    Dim box As System.Windows.Forms.TextBox = row.Controls.OfType(Of System.Windows.Forms.TextBox)().First()
                     If box.Text.Trim().Length > 0 AndAlso Not Global.GartaNia.Fundamentals.Constants.Web.ValidateEmail(box.Text) Then
                         _ErrorProvider.SetError(box, Global.GartaNia.Fundamentals.Label.GetLabel("@General_InvalidEmailAddress"))
                         valid = False
@@ -285,8 +285,8 @@ Namespace UserInterface.User
             If _EmailAddresses Is Nothing OrElse _Filling Then Return
             Dim kept As New List(Of Global.GartaNia.Fundamentals.Model.Users.EmailAddress)
             For Each row As System.Windows.Forms.Control In _Rows.Controls
-                Dim box As System.Windows.Forms.TextBox = CType(row.Controls(0), System.Windows.Forms.TextBox)
-                Dim primary As System.Windows.Forms.RadioButton = CType(row.Controls(1), System.Windows.Forms.RadioButton)
+                Dim box As System.Windows.Forms.TextBox = row.Controls.OfType(Of System.Windows.Forms.TextBox)().First()
+                Dim primary As System.Windows.Forms.RadioButton = row.Controls.OfType(Of System.Windows.Forms.RadioButton)().First()
                 Dim text As String = box.Text.Trim()
                 If text.Length = 0 Then Continue For
                 Dim address As Global.GartaNia.Fundamentals.Model.Users.EmailAddress = TryCast(row.Tag, Global.GartaNia.Fundamentals.Model.Users.EmailAddress)
@@ -334,7 +334,7 @@ Namespace UserInterface.User
 
         Private Sub Primary_Click(sender As Object, e As EventArgs)
             For Each row As System.Windows.Forms.Control In _Rows.Controls
-                Dim primary As System.Windows.Forms.RadioButton = CType(row.Controls(1), System.Windows.Forms.RadioButton)
+                Dim primary As System.Windows.Forms.RadioButton = row.Controls.OfType(Of System.Windows.Forms.RadioButton)().First()
                 primary.Checked = primary Is sender
             Next
             If Not _Filling Then RaiseEvent ValueChanged()
@@ -343,7 +343,7 @@ Namespace UserInterface.User
         Private Sub Row_TextChanged(sender As Object, e As EventArgs)
             If _Filling Then Return
             Dim lastRow As System.Windows.Forms.Control = _Rows.Controls(_Rows.Controls.Count - 1)
-            If lastRow.Controls(0) Is sender AndAlso CType(sender, System.Windows.Forms.TextBox).Text.Length > 0 Then
+            If lastRow.Controls.OfType(Of System.Windows.Forms.TextBox)().First() Is sender AndAlso CType(sender, System.Windows.Forms.TextBox).Text.Length > 0 Then
                 AddRow(Nothing)
                 UpdateHeight()
             End If
