@@ -222,6 +222,14 @@ Partial Public Class JobHandler
                  "GartaNia_Fundamentals_Provider_AgendaAttachment_LoadById", "GartaNia_Fundamentals_Provider_AgendaAttachment_LoadByAgendaItemId",
                  "GetOrganizationHierachyByItemId", "LoadSearchQuery", "LoadMessagesByShipmentId"
                 Return RunTabsJob(name, p, caller)
+            ' ---- the administration windows: users, units, types, currencies, labels, menus, logs ... (JobHandler.Administration.vb) ----
+            Case "User_Save", "OrganizationalUnitLoadLevel", "OrganizationalUnitSave", "DocumentType_Save", "Currency_Command_LoadAll", "Currency_Command_Save",
+                 "LocalizationLabelSaveAllManualLabel", "LocalizationLabelSaveByAlias", "UserDefinedMenu_LoadByType", "UserDefinedMenu_Save",
+                 "LoadAllReports", "SaveReport", "WebHook_Save", "APIApplication_Save", "LoadAllCaseArchiveMappings", "SaveCaseArchiveMapping",
+                 "SearchCriteria_Save", "UserMobile_LoadAll", "UserMobile_Expire", "LoadLog", "SaveLog", "Log_Search_LoadLog", "PermissionLogLoadPermissionLog",
+                 "Save_PreferencesPerUser", "EmailAddress_Model_LoadByParent", "EmailAddress_Model_SaveList", "LoadLinkedPictureByRecordId",
+                 "SaveLinkedPicture", "SaveThumbLinkedPicture", "DeleteLinkedPictureByRecordId"
+                Return RunAdministrationJob(name, p, caller)
 
             ' ---- what the user may do on a record (JobHandler.Permission.vb) ----
             Case "LoadPermission", "HasPermission"
