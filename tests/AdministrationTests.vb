@@ -140,14 +140,6 @@ Public Module AdministrationTry
         explorer.BeginInvoke(New Windows.Forms.MethodInvoker(Sub() button.RaiseClick()))
     End Sub
 
-    Public Function OnUi(Of T)(form As Windows.Forms.Control, work As Func(Of T)) As T
-        Return CType(form.Invoke(work), T)
-    End Function
-
-    Public Sub OnUi(form As Windows.Forms.Control, work As Action)
-        form.Invoke(work)
-    End Sub
-
     Public Function Grid(form As Windows.Forms.Form) As Windows.Forms.DataGridView
         Return CType(form.GetType().GetField("Grid", Flags).GetValue(form), Windows.Forms.DataGridView)
     End Function

@@ -140,28 +140,6 @@ Public Module DocumentJobsTry
 
 #Region " Helpers "
 
-    ''' <summary>Runs work on the UI thread of control and waits for it.</summary>
-    Public Sub OnUi(control As Control, work As Action)
-        control.Invoke(New MethodInvoker(Sub() work()))
-    End Sub
-
-    Public Function OnUi(Of T)(control As Control, work As Func(Of T)) As T
-        Return CType(control.Invoke(work), T)
-    End Function
-
-    ''' <summary>A field or property of target by name (the designer's WithEvents fields are properties).</summary>
-    Public Function Member(target As Object, name As String) As Object
-        Dim type = target.GetType()
-        While type IsNot Nothing
-            Dim p = type.GetProperty(name, Flags Or BindingFlags.DeclaredOnly)
-            If p IsNot Nothing Then Return p.GetValue(target)
-            Dim f = type.GetField(name, Flags Or BindingFlags.DeclaredOnly)
-            If f IsNot Nothing Then Return f.GetValue(target)
-            type = type.BaseType
-        End While
-        Throw New MissingMemberException(target.GetType().Name, name)
-    End Function
-
     ''' <summary>Clicks the ribbon button of the main window without waiting (its job may open a modal window).</summary>
     Public Sub Click(explorer As Form, buttonName As String)
         explorer.BeginInvoke(New MethodInvoker(Sub() CType(Member(explorer, buttonName), DevComponents.DotNetBar.BaseItem).RaiseClick()))

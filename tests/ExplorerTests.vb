@@ -52,6 +52,28 @@ Public Module ExplorerTry
     End Function
 
     ''' <summary>Starts this assembly with the job on the stand-in's port; what it printed.</summary>
+    ''' <summary>Runs work on the UI thread of control and waits for it.</summary>
+    Public Sub OnUi(control As Control, work As Action)
+        control.Invoke(New MethodInvoker(Sub() work()))
+    End Sub
+
+    Public Function OnUi(Of T)(control As Control, work As Func(Of T)) As T
+        Return CType(control.Invoke(work), T)
+    End Function
+
+    ''' <summary>A field or property of target by name (the designer's WithEvents fields are properties).</summary>
+    Public Function Member(target As Object, name As String) As Object
+        Dim type = target.GetType()
+        While type IsNot Nothing
+            Dim p = type.GetProperty(name, Flags Or BindingFlags.DeclaredOnly)
+            If p IsNot Nothing Then Return p.GetValue(target)
+            Dim f = type.GetField(name, Flags Or BindingFlags.DeclaredOnly)
+            If f IsNot Nothing Then Return f.GetValue(target)
+            type = type.BaseType
+        End While
+        Throw New MissingMemberException(target.GetType().Name, name)
+    End Function
+
     Public Function RunInOwnProcess(port As Integer, job As String) As String
         Dim info As New ProcessStartInfo("mono", $"""{GetType(ExplorerTry).Assembly.Location}"" {job} {port}") With {
             .UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = Path.GetDirectoryName(GetType(ExplorerTry).Assembly.Location)}

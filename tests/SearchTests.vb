@@ -148,12 +148,6 @@ Public Module QuickSearchTry
         Return result
     End Function
 
-    ''' <summary>A field (the designer's _Name) or property of the form or control.</summary>
-    Public Function Member(owner As Object, name As String) As Object
-        Dim field = If(owner.GetType().GetField("_" & name, Flags), owner.GetType().GetField(name, Flags))
-        If field IsNot Nothing Then Return field.GetValue(owner)
-        Return owner.GetType().GetProperty(name, Flags).GetValue(owner)
-    End Function
 End Module
 
 ''' <summary>Works the search tab: a free text, an invalid one and a saved search; prints what each found.</summary>
@@ -161,27 +155,27 @@ Public Module SearchTabTry
 
     Public Sub Run(explorer As Form)
         SearchMessages.Answer(explorer)
-        Dim tree = CType(QuickSearchTry.Member(explorer, "OUTree"), DevComponents.AdvTree.AdvTree)
+        Dim tree = CType(Member(explorer, "OUTree"), DevComponents.AdvTree.AdvTree)
         explorer.Invoke(New MethodInvoker(Sub() tree.SelectedNode = tree.Nodes(0)))
-        explorer.Invoke(New MethodInvoker(Sub() CType(QuickSearchTry.Member(explorer, "SearchButtonItem"), DevComponents.DotNetBar.BaseItem).RaiseClick()))
-        Dim panel = CType(QuickSearchTry.Member(explorer, "SearchFilterFlowControl"), Control)
+        explorer.Invoke(New MethodInvoker(Sub() CType(Member(explorer, "SearchButtonItem"), DevComponents.DotNetBar.BaseItem).RaiseClick()))
+        Dim panel = CType(Member(explorer, "SearchFilterFlowControl"), Control)
         ' The detailed result list.
         SearchFor(explorer, panel, "2025")
         Console.WriteLine("search tab '2025': " & QuickSearchTry.WaitUntil(explorer, Function()
-                                                                                       Dim results As Object = QuickSearchTry.Member(explorer, "SearchResults")
+                                                                                       Dim results As Object = Member(explorer, "SearchResults")
                                                                                        If results Is Nothing OrElse results.RowsCount = 0 Then Return Nothing
                                                                                        Return String.Join(", ", CType(results.Items, IEnumerable).Cast(Of Object)().Select(Function(r) CStr(r.DisplayName)))
                                                                                    End Function))
         SearchFor(explorer, panel, "-lease")
         Console.WriteLine("search tab '-lease': " & SearchMessages.WaitFor("@General_ParameterFreeTextInvalid"))
         ' The user's saved searches; the first one opened in the panel (double click) and run.
-        explorer.Invoke(New MethodInvoker(Sub() CType(QuickSearchTry.Member(explorer, "SearchListAllButtonItem"), DevComponents.DotNetBar.BaseItem).RaiseClick()))
-        Dim saved As Object = QuickSearchTry.Member(explorer, "AllSearches")
+        explorer.Invoke(New MethodInvoker(Sub() CType(Member(explorer, "SearchListAllButtonItem"), DevComponents.DotNetBar.BaseItem).RaiseClick()))
+        Dim saved As Object = Member(explorer, "AllSearches")
         Console.WriteLine("saved searches: " & CStr(explorer.Invoke(New Func(Of String)(Function() String.Join(", ", CType(saved.Grid.Rows, IEnumerable).Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)))))))
         explorer.Invoke(New MethodInvoker(Sub() GetType(DataGridView).GetMethod("OnCellDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(saved.Grid, New Object() {New DataGridViewCellEventArgs(0, 0)})))
         SearchFor(explorer, panel, "")
         Console.WriteLine("saved search 'Edited since November': " & QuickSearchTry.WaitUntil(explorer, Function()
-                                                                                                         Dim found As IEnumerable = CType(QuickSearchTry.Member(explorer, "SearchResultHierarhyItems"), IEnumerable)
+                                                                                                         Dim found As IEnumerable = CType(Member(explorer, "SearchResultHierarhyItems"), IEnumerable)
                                                                                                          If found Is Nothing OrElse Not found.Cast(Of Object)().Any() Then Return Nothing
                                                                                                          Return String.Join(", ", found.Cast(Of Object)().Select(Function(i) CStr(i.DisplayName)))
                                                                                                      End Function))

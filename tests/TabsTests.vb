@@ -90,32 +90,10 @@ Public Module TabsTry
 
     Private ReadOnly Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
 
-    ''' <summary>A field or property of target by name (private ones too).</summary>
-    Public Function Member(target As Object, name As String) As Object
-        Dim type = target.GetType()
-        While type IsNot Nothing
-            Dim field = type.GetField(name, Flags Or BindingFlags.DeclaredOnly)
-            If field IsNot Nothing Then Return field.GetValue(target)
-            Dim prop = type.GetProperty(name, Flags Or BindingFlags.DeclaredOnly)
-            If prop IsNot Nothing Then Return prop.GetValue(target)
-            type = type.BaseType
-        End While
-        Throw New MissingMemberException(target.GetType().Name, name)
-    End Function
-
     ''' <summary>Calls the method name of target (private ones too) with args.</summary>
     Public Function CallMember(target As Object, name As String, ParamArray args As Object()) As Object
         Return target.GetType().GetMethods(Flags).First(Function(m) m.Name = name AndAlso m.GetParameters().Length = args.Length).Invoke(target, args)
     End Function
-
-    ''' <summary>Runs work on the UI thread of form and waits for it.</summary>
-    Public Function OnUi(Of T)(form As Form, work As Func(Of T)) As T
-        Return CType(form.Invoke(work), T)
-    End Function
-
-    Public Sub OnUi(form As Form, work As Action)
-        form.Invoke(work)
-    End Sub
 
     ''' <summary>
     ''' The object form (a DocumentBaseHost) that the job opened modally, once shown, and its inner
@@ -128,7 +106,7 @@ Public Module TabsTry
     End Function
 
     ''' <summary>Clicks the button of control (its only one, or the one with text).</summary>
-    Public Sub ClickButton(control As Control, Optional text As String = Nothing)
+    Public Sub ClickChildButton(control As Control, Optional text As String = Nothing)
         OnUi(control.FindForm(), Sub() control.Controls.OfType(Of Button)().First(Function(b) text Is Nothing OrElse b.Text = text).PerformClick())
     End Sub
 
@@ -178,14 +156,14 @@ Public Module TasksTry
         explorer.BeginInvoke(New MethodInvoker(Sub() CallMember(explorer, "AddTaskClick", button, EventArgs.Empty)))
         Dim host As Form = Nothing
         Dim field = WaitForObjectForm(host)
-        ClickButton(field)
+        ClickChildButton(field)
         Console.WriteLine("without a subject: " & OnUi(host, Function() CType(Member(field, "DocumentBaseErrorProvider"), ErrorProvider).GetError(CType(Member(field, "_SubjectBox"), Control))))
         OnUi(host, Sub()
                        CType(Member(field, "_SubjectBox"), TextBox).Text = "Check the figures"
                        Dim assignedTo = CType(Member(field, "_AssignedToBox"), ComboBox)
                        assignedTo.SelectedItem = assignedTo.Items.OfType(Of Users.User)().First(Function(u) u.Account = "second")
                    End Sub)
-        ClickButton(field)
+        ClickChildButton(field)
         Threading.Thread.Sleep(2000)
 
         ' The Tasks tab lists demo's tasks; a double-click opens one, and demo completes it.
@@ -197,7 +175,7 @@ Public Module TasksTry
         explorer.BeginInvoke(New MethodInvoker(Sub() CallMember(explorer, "NotificationExplorer_GridDoubleClick", Member(explorer, "NotificationExplorer"), tasks.First())))
         field = WaitForObjectForm(host)
         OnUi(host, Sub() CType(Member(field, "_StatusBox"), ComboBox).SelectedItem = Notification.Notification.StatusType.Completed)
-        ClickButton(field)
+        ClickChildButton(field)
         Threading.Thread.Sleep(2000)
     End Sub
 End Module
@@ -260,7 +238,7 @@ Public Module AgendaTry
         Dim host As Form = Nothing
         Dim field = StartJob(explorer, "AgendaCommitteeAddGartaNiaRibbonButton", host)
         OnUi(host, Sub() CType(Member(field, "_NameBox"), TextBox).Text = "Finance committee")
-        ClickButton(field)
+        ClickChildButton(field)
         Threading.Thread.Sleep(1000)
         Dim committee = ExplorerTry.ShowChildren(explorer, root, "Finance committee")
         Console.WriteLine("committees: " & committee.Text)
@@ -268,14 +246,14 @@ Public Module AgendaTry
         OnUi(explorer, Sub() tree.SelectedNode = committee)
         field = StartJob(explorer, "AgendaMeetingCreateButtonItem", host)
         OnUi(host, Sub() CType(Member(field, "_TitleBox"), TextBox).Text = "Board meeting")
-        ClickButton(field)
+        ClickChildButton(field)
         Console.WriteLine("meeting without a date: " & OnUi(host, Function() CType(Member(field, "DocumentBaseErrorProvider"), ErrorProvider).GetError(CType(Member(field, "_StartPicker"), Control))))
         OnUi(host, Sub()
                        Dim start = CType(Member(field, "_StartPicker"), DateTimePicker)
                        start.Value = New Date(2027, 1, 14, 10, 0, 0)
                        start.Checked = True
                    End Sub)
-        ClickButton(field)
+        ClickChildButton(field)
         Threading.Thread.Sleep(1000)
         Dim agendaExplorer = Member(explorer, "AgendaExplorer")
         Console.WriteLine("meetings of Finance committee: " & OnUi(explorer, Function() String.Join(", ", CType(Member(Member(agendaExplorer, "_Meetings"), "Items"), IEnumerable).Cast(Of Agenda.AgendaMeeting)().Select(Function(m) m.Title))))
@@ -300,7 +278,7 @@ Public Module AgendaTry
                          CType(Member(picker, "OKButton"), Button).PerformClick()
                      End Sub)
         Threading.Thread.Sleep(1000)
-        ClickButton(field, Global.GartaNia.Client.Label.GetLabel("@General_Save"))
+        ClickChildButton(field, Global.GartaNia.Client.Label.GetLabel("@General_Save"))
         Threading.Thread.Sleep(2000)
         Dim items = Member(agendaExplorer, "AgendaItemsExplorer")
         Console.WriteLine("items of Board meeting: " & OnUi(explorer, Function() String.Join(", ", Enumerable.Range(0, CInt(items.RowsCount)).Select(Function(i) CStr(items.GetOuItemByRowIndex(i).ItemName)))))

@@ -12,8 +12,6 @@ Imports System.Globalization
 Partial Public Class JobHandler
 
     ' The kinds of item a search may ask for, by the nodeType of the data's tree nodes.
-    Private Const NODETYPE_FILE As String = "3"
-    Private Const NODETYPE_FILEFOLDER As String = "4"
     Private Const NODETYPE_OUFOLDER As String = "2"
     ' What the client splits the answer of GetOrganizationHierachySearch at: the hits, then the
     ' "more results" flag.
@@ -149,9 +147,9 @@ Partial Public Class JobHandler
     Private Function SearchNodes(ByVal search As XElement) As IEnumerable(Of XElement)
         Dim preferences As XElement = PreferencesOf(search)
         Dim kinds As New List(Of String)
-        If Flag(search, "searchFiles") Then kinds.Add(NODETYPE_FILE)
+        If Flag(search, "searchFiles") Then kinds.Add(CStr(NODETYPE_FILE))
         If Flag(search, "searchDocuments") Then kinds.Add(NODETYPE_DOCUMENT.ToString())
-        If Flag(search, "searchFileFolders") Then kinds.Add(NODETYPE_FILEFOLDER)
+        If Flag(search, "searchFileFolders") Then kinds.Add(CStr(NODETYPE_FILEFOLDER))
         If Flag(search, "searchOuFolders") Then kinds.Add(NODETYPE_OUFOLDER)
         Dim freeText As String = If(CStr(search.Attribute("searchText")), String.Empty)
         Dim title As String = If(CStr(preferences.Attribute("searchTitle")), String.Empty)
@@ -251,7 +249,7 @@ Partial Public Class JobHandler
     ''' <summary>The record of a file or document node (Nothing for other nodes or without one).</summary>
     Private Function RecordOf(ByVal node As XElement) As XElement
         Select Case CStr(node.Attribute("nodeType"))
-            Case NODETYPE_FILE
+            Case CStr(NODETYPE_FILE)
                 Return _Data.FindRecord("File", "id", CStr(node.Attribute("id")))
             Case NODETYPE_DOCUMENT.ToString()
                 Return _Data.FindRecord("Document", "id", CStr(node.Attribute("id")))

@@ -6,9 +6,6 @@
 ' client's model writes and reads; what the client saves is stored and loaded back.
 Partial Public Class JobHandler
 
-    Private Const TABLE_DOCUMENT As Integer = 10
-    Private Const TABLE_FILE As Integer = 5
-    Private Const NODETYPE_FILE As Integer = 3
     Private Const TASK_STATUS_COMPLETED As Integer = 2
     Private Const ALERT_EVENT_NOTIFICATION As Integer = 5
     Private Const NODETYPE_AGENDA_MEETING As Integer = 79
