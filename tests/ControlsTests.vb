@@ -77,12 +77,34 @@ Public Class ControlsTests
     End Sub
 
     <Fact>
-    Public Sub DebugFormStopsWatching()
-        Using form As New WSDebugger.UserInterface.Forms.DebugForm()
-            form.Show() : Application.DoEvents()
-            form.UpdateWatcherState(False)
-            Assert.False(form.GetWatcherState())
-        End Using
+    Public Sub DebugFormListsTheTracesTheProviderSendsInDebugMode()
+        Dim port = ServerStandIn.FreePort()
+        Dim server = ServerStandIn.Start(port, ServerStandIn.CopyData())
+        Dim url = "http://127.0.0.1:" & port
+        GartaNia.ApplicationContext.CreateWebServerApplicationContext(url, url)
+        Dim provider = GartaNia.Fundamentals.Model.Providers.WebService.Provider.Create(GartaNia.Fundamentals.Model.Session.WebServiceSession.Create())
+        Try
+            Using form As New WSDebugger.UserInterface.Forms.DebugForm()
+                form.Show() : Application.DoEvents()
+                GartaNia.Fundamentals.Model.Providers.WebService.Provider.DebugMessageProvider = New GartaNia.Client.ClientServices.MsmqDebugMessageProvider()
+                GartaNia.Fundamentals.Model.Providers.WebService.Provider.DebugMode = True
+                GartaNia.Fundamentals.Model.Users.User.LoadByPassword(provider, "demo", "demo", "")
+                GartaNia.Fundamentals.Model.Users.User.LoadByPassword(provider, "second", "second", "")
+                Dim list = CType(form.Controls.Find("MessageListBox", True)(0), ListView)
+                Dim until = Now.AddSeconds(10)
+                While list.Items.Count < 2 AndAlso Now < until
+                    Application.DoEvents() : Threading.Thread.Sleep(50)
+                End While
+                Dim rows = list.Items.Cast(Of ListViewItem)().Select(Function(i) String.Join("|", i.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(s) s.Text))).ToList()
+                Assert.Equal(2, rows.Count)
+                Assert.All(rows, Sub(row) Assert.StartsWith("User_LoadByAccountAndDomainAndPassword|", row))
+                Assert.Contains("second", rows(1))
+            End Using
+        Finally
+            GartaNia.Fundamentals.Model.Providers.WebService.Provider.DebugMode = False
+            GartaNia.Fundamentals.Model.Providers.WebService.Provider.DebugMessageProvider = Nothing
+            server.Kill()
+        End Try
     End Sub
 
     <Fact>

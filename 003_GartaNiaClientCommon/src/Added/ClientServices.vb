@@ -3,15 +3,21 @@
 
 Namespace Global.GartaNia.Client.ClientServices
     ''' <summary>
-    ''' The debug message sink of the web-service provider. The client sends its debug messages to
-    ''' a message queue where one is installed; without one (as here) they go to the trace
-    ''' listeners, labelled.
+    ''' The debug message sink of the web-service provider. The client sends each debug message to
+    ''' the private message queue its label names (.\Private$\GartaNiaDebug, which the debug forms
+    ''' open), in the queue's default XML form that the forms read back; while there is no such
+    ''' queue, they go to the trace listeners, labelled.
     ''' </summary>
     Public Class MsmqDebugMessageProvider
         Implements Global.GartaNia.Fundamentals.Model.Providers.WebService.Provider.IDebugMessageProvider
 
         Public Sub Send(payload As String, Optional label As String = Nothing) Implements Global.GartaNia.Fundamentals.Model.Providers.WebService.Provider.IDebugMessageProvider.Send
-            Trace.WriteLine(payload, If(label, "GartaNia debug"))
+            Dim path As String = ".\Private$\" & If(label, "GartaNiaDebug")
+            If Global.System.Messaging.MessageQueue.Exists(path) Then
+                Call New Global.System.Messaging.MessageQueue(path).Send(payload)
+            Else
+                Trace.WriteLine(payload, If(label, "GartaNia debug"))
+            End If
         End Sub
     End Class
 

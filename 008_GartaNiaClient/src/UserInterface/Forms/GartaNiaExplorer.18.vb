@@ -295,6 +295,7 @@ Partial Public Class GartaNiaExplorer
                 If DebugKeyExists Then
                     ' Debug mode
                     Providers.WebService.Provider.DebugMode = True
+                    If Providers.WebService.Provider.DebugMessageProvider Is Nothing Then Providers.WebService.Provider.DebugMessageProvider = New Global.GartaNia.Client.ClientServices.MsmqDebugMessageProvider()
                 ElseIf OfflineKeyExists Then
                     ' Offline mode
                     ShowOfflineMode()
