@@ -40,6 +40,7 @@ Public Module ExplorerTry
     <STAThread>
     Public Function Main(args As String()) As Integer
         If args.Length < 2 Then Return 1
+        If args(0) = "setup" Then Return InstallTry.Install(args(1))
         Dim url = $"http://127.0.0.1:{args(1)}/GartaNia/GartaNiaWebServer/Service.asmx"
         Dim settings = CType(ClientAssembly.GetType("GartaNia.Client.Settings", True).GetProperty("Default", Flags).GetValue(Nothing), Configuration.SettingsBase)
         settings("GartaNiaServer") = url
