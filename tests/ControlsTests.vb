@@ -26,6 +26,8 @@ Public Class ControlsTests
             form.Show() : Application.DoEvents()
             editor.QueryText = "SELECT * FROM Orders WHERE Total > [Workflow.Amount]"
             Dim text As RichTextBox = editor.Controls.OfType(Of ICSharpCode.TextEditor.TextEditorControl)().First().ActiveTextAreaControl.TextArea
+            ' A fixed-width font: the coloured (bold) runs stand where the plain ones leave off.
+            Assert.Equal(TextRenderer.MeasureText("iiiii", text.Font).Width, TextRenderer.MeasureText("WHERE", text.Font).Width)
             text.Select(0, 6)
             Assert.Equal("Blue", text.SelectionColor.Name)
             text.Select(text.Text.IndexOf("[Workflow.Amount]"), 17)
@@ -37,17 +39,21 @@ Public Class ControlsTests
     End Sub
 
     <Fact>
-    Public Sub NumberFormatDialogKeepsPatternAndCurrencyPlace()
+    Public Sub NumberFormatDialogTakesTheDecimalPlacesAndKeepsTheCurrencyPlace()
         Dim suffix = GartaNia.Fundamentals.Model.Designer.Double.TypeShowCurrencyCode.Suffix
         Using dialog As New GartaNia.PropertyGridEx.NumberEditorDialog(True, "#,###.00", True, "DKK", suffix)
-            Dim timer As New Timer With {.Interval = 300}
+            Dim timer As New Timer With {.Interval = 300}, boxWidth = 0
             AddHandler timer.Tick, Sub()
                                        timer.Stop()
+                                       Dim decimals = CType(dialog.Controls.Find("DecimalPlacesNumericUpDown", True)(0), NumericUpDown)
+                                       boxWidth = decimals.Width
+                                       decimals.UpButton()
                                        CType(dialog.Controls.Find("OKButtonX", True)(0), Button).PerformClick()
                                    End Sub
             timer.Start()
             Assert.Equal(DialogResult.OK, dialog.ShowDialog())
-            Assert.Equal("#,###.00", dialog.Pattern)
+            Assert.Equal(39, boxWidth)
+            Assert.Equal("#,###.000", dialog.Pattern)
             Assert.Equal(suffix, dialog.WhereShowCurrencyCode)
         End Using
     End Sub

@@ -132,7 +132,6 @@ Partial Class NumberEditorDialog
         '
         'DecimalPlacesNumericUpDown
         '
-        Me.DecimalPlacesNumericUpDown.AutoSize = True
         Me.DecimalPlacesNumericUpDown.Location = New System.Drawing.Point(90, 3)
         Me.DecimalPlacesNumericUpDown.Maximum = New Decimal(New Integer() {30, 0, 0, 0})
         Me.DecimalPlacesNumericUpDown.Name = "DecimalPlacesNumericUpDown"

@@ -15,6 +15,8 @@ Namespace ICSharpCode.TextEditor
         Private ReadOnly _Document As DefaultDocument
 
         Public Sub New()
+            ' The editor writes in a fixed-width font unless it is given another (Courier New, 10pt).
+            Me.Font = New Font("Courier New", 10.0F)
             _TextAreaControl = New TextAreaControl(Me) With {.Dock = DockStyle.Fill}
             _Document = New DefaultDocument(Me)
             Me.Controls.Add(_TextAreaControl)
