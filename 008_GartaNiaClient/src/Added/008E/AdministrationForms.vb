@@ -10,8 +10,9 @@ Namespace UserInterface.Forms
     ''' A window that lists records in a grid (the properties ShowColumns names, else one column per
     ''' public property of the records); Refresh loads them again. The records come from the loader
     ''' given when made. A window that calls AllowEditing lets the user change the properties it
-    ''' names and add records (NewRecord): Save checks each changed record (CheckRecord, whose
-    ''' message is shown and stops the save) and saves it (SaveRecord), then loads the list again.
+    ''' names and add records (RecordsOf says how they are made, checked and saved): Save checks
+    ''' each changed record (a refusal's message is shown and stops the save) and saves it, then
+    ''' loads the list again.
     ''' </summary>
     Public Class ModelListForm
         Inherits BaseClasses.GartaNiaBaseForm
@@ -114,17 +115,38 @@ Namespace UserInterface.Forms
             ButtonPanel.Controls.Add(button)
         End Sub
 
+        ' How the window makes, checks and saves its records (RecordsOf).
+        Private _NewRecord As Func(Of Fundamentals.Model.Provider, Object)
+        Private _MandatoryValue As Func(Of Object, String)
+        Private _MandatoryLabel As String
+        Private _SaveRecord As Action(Of Object)
+
+        ''' <summary>
+        ''' The records are of type T: save saves one, create (where given) makes a new one, and a
+        ''' record whose mandatory value is empty is refused with the message that the field (its
+        ''' label alias given) is mandatory.
+        ''' </summary>
+        Protected Sub RecordsOf(Of T)(save As Action(Of T), Optional create As Func(Of Fundamentals.Model.Provider, T) = Nothing,
+                                      Optional mandatory As Func(Of T, String) = Nothing, Optional mandatoryLabel As String = "@General_Name")
+            _SaveRecord = Sub(record) save(DirectCast(record, T))
+            If create IsNot Nothing Then _NewRecord = Function(p) create(p)
+            If mandatory IsNot Nothing Then _MandatoryValue = Function(record) mandatory(DirectCast(record, T))
+            _MandatoryLabel = mandatoryLabel
+        End Sub
+
         ''' <summary>A new record of the list, Nothing where the window adds none.</summary>
-        Protected Overridable Function NewRecord(provider As Fundamentals.Model.Provider) As Object
-            Return Nothing
+        Private Function NewRecord(provider As Fundamentals.Model.Provider) As Object
+            Return If(_NewRecord Is Nothing, Nothing, _NewRecord(provider))
         End Function
 
         ''' <summary>What is wrong with the record, as the message the user is shown; Nothing when it may be saved.</summary>
-        Protected Overridable Function CheckRecord(record As Object) As String
+        Private Function CheckRecord(record As Object) As String
+            If _MandatoryValue IsNot Nothing AndAlso String.IsNullOrWhiteSpace(_MandatoryValue(record)) Then Return MandatoryMessage(_MandatoryLabel)
             Return Nothing
         End Function
 
-        Protected Overridable Sub SaveRecord(record As Object)
+        Private Sub SaveRecord(record As Object)
+            If _SaveRecord IsNot Nothing Then _SaveRecord(record)
         End Sub
 
         ''' <summary>The message that a field the user must fill in (its label alias given) is empty.</summary>
@@ -300,15 +322,7 @@ Namespace UserInterface.Forms
             Controls.Add(MenuBuilderTabControl)
             ShowColumns(Of Fundamentals.Model.Menu.UserDefinedMenu)("Title", "Type")
             AllowEditing(False, "Title")
-        End Sub
-
-        Protected Overrides Function CheckRecord(record As Object) As String
-            If String.IsNullOrWhiteSpace(DirectCast(record, Fundamentals.Model.Menu.UserDefinedMenu).Title) Then Return MandatoryMessage("@General_Name")
-            Return Nothing
-        End Function
-
-        Protected Overrides Sub SaveRecord(record As Object)
-            Fundamentals.Model.Menu.UserDefinedMenu.Save(Provider, DirectCast(record, Fundamentals.Model.Menu.UserDefinedMenu))
+            RecordsOf(Of Fundamentals.Model.Menu.UserDefinedMenu)(Sub(r) Fundamentals.Model.Menu.UserDefinedMenu.Save(Provider, r), mandatory:=Function(r) r.Title)
         End Sub
     End Class
 
@@ -320,15 +334,7 @@ Namespace UserInterface.Forms
             MyBase.New("@General_ReportManager", Function(p) Fundamentals.Model.LicenseManager.Reporting.Report.LoadAll(p))
             ShowColumns(Of Fundamentals.Model.LicenseManager.Reporting.Report)("ReportName", "Description", "Active")
             AllowEditing(False, "ReportName", "Description", "Active")
-        End Sub
-
-        Protected Overrides Function CheckRecord(record As Object) As String
-            If String.IsNullOrWhiteSpace(DirectCast(record, Fundamentals.Model.LicenseManager.Reporting.Report).ReportName) Then Return MandatoryMessage("@General_Name")
-            Return Nothing
-        End Function
-
-        Protected Overrides Sub SaveRecord(record As Object)
-            DirectCast(record, Fundamentals.Model.LicenseManager.Reporting.Report).Save()
+            RecordsOf(Of Fundamentals.Model.LicenseManager.Reporting.Report)(Sub(r) r.Save(), mandatory:=Function(r) r.ReportName)
         End Sub
     End Class
 
@@ -340,19 +346,7 @@ Namespace UserInterface.Forms
             MyBase.New("@General_WebhookManager", Function(p) Fundamentals.Model.WebHook.WebHook.LoadAll(p))
             ShowColumns(Of Fundamentals.Model.WebHook.WebHook)("Name", "Enabled", "Url", "Description")
             AllowEditing(True, "Name", "Enabled", "Url", "Description")
-        End Sub
-
-        Protected Overrides Function NewRecord(provider As Fundamentals.Model.Provider) As Object
-            Return Fundamentals.Model.WebHook.WebHook.Create(provider)
-        End Function
-
-        Protected Overrides Function CheckRecord(record As Object) As String
-            If String.IsNullOrWhiteSpace(DirectCast(record, Fundamentals.Model.WebHook.WebHook).Name) Then Return MandatoryMessage("@General_Name")
-            Return Nothing
-        End Function
-
-        Protected Overrides Sub SaveRecord(record As Object)
-            DirectCast(record, Fundamentals.Model.WebHook.WebHook).Save()
+            RecordsOf(Of Fundamentals.Model.WebHook.WebHook)(Sub(r) r.Save(), Function(p) Fundamentals.Model.WebHook.WebHook.Create(p), Function(r) r.Name)
         End Sub
     End Class
 
@@ -396,6 +390,10 @@ Namespace UserInterface.Forms
             MyBase.New("@General_Labels", AddressOf LoadLabels)
             ShowColumns(Of Fundamentals.Model.Localization.Label)("Alias", "OriginalText", "CustomText")
             AllowEditing(False, "CustomText")
+            RecordsOf(Of Fundamentals.Model.Localization.Label)(Sub(r)
+                                                                    r.Save()
+                                                                    Client.LabelEditChangeTracker.MarkChanged()
+                                                                End Sub)
         End Sub
 
         ''' <summary>The labels, each showing (and taking) its texts in the language of the user.</summary>
@@ -406,11 +404,6 @@ Namespace UserInterface.Forms
             Next
             Return labels
         End Function
-
-        Protected Overrides Sub SaveRecord(record As Object)
-            DirectCast(record, Fundamentals.Model.Localization.Label).Save()
-            Client.LabelEditChangeTracker.MarkChanged()
-        End Sub
     End Class
 
     ''' <summary>The mobile devices signed in by the users; Delete signs the selected one out.</summary>
@@ -505,19 +498,7 @@ Namespace UserInterface.Archiving
             MyBase.New("@General_Archiving", Function(p) Fundamentals.Model.DocumentBox.CaseArchiveMapping.LoadAll(p))
             ShowColumns(Of Fundamentals.Model.DocumentBox.CaseArchiveMapping)("Name", "FileTypeIsUsed", "FileTypeId")
             AllowEditing(True, "Name", "FileTypeIsUsed", "FileTypeId")
-        End Sub
-
-        Protected Overrides Function NewRecord(provider As Fundamentals.Model.Provider) As Object
-            Return Fundamentals.Model.DocumentBox.CaseArchiveMapping.Create(provider)
-        End Function
-
-        Protected Overrides Function CheckRecord(record As Object) As String
-            If String.IsNullOrWhiteSpace(DirectCast(record, Fundamentals.Model.DocumentBox.CaseArchiveMapping).Name) Then Return Forms.ModelListForm.MandatoryMessage("@General_Name")
-            Return Nothing
-        End Function
-
-        Protected Overrides Sub SaveRecord(record As Object)
-            DirectCast(record, Fundamentals.Model.DocumentBox.CaseArchiveMapping).Save()
+            RecordsOf(Of Fundamentals.Model.DocumentBox.CaseArchiveMapping)(Sub(r) r.Save(), Function(p) Fundamentals.Model.DocumentBox.CaseArchiveMapping.Create(p), Function(r) r.Name)
         End Sub
     End Class
 End Namespace
@@ -531,19 +512,7 @@ Namespace UserInterface.DatabaseConnection
             MyBase.New("@General_DatabaseConnections", Function(p) Fundamentals.Model.DatabaseConnection.DatabaseConnection.LoadAll(p))
             ShowColumns(Of Fundamentals.Model.DatabaseConnection.DatabaseConnection)("Name", "Server", "Database", "User", "Password")
             AllowEditing(True, "Name", "Server", "Database", "User", "Password")
-        End Sub
-
-        Protected Overrides Function NewRecord(provider As Fundamentals.Model.Provider) As Object
-            Return Fundamentals.Model.DatabaseConnection.DatabaseConnection.Create(provider)
-        End Function
-
-        Protected Overrides Function CheckRecord(record As Object) As String
-            If String.IsNullOrWhiteSpace(DirectCast(record, Fundamentals.Model.DatabaseConnection.DatabaseConnection).Name) Then Return Forms.ModelListForm.MandatoryMessage("@General_Name")
-            Return Nothing
-        End Function
-
-        Protected Overrides Sub SaveRecord(record As Object)
-            Fundamentals.Model.DatabaseConnection.DatabaseConnection.Save(Provider, DirectCast(record, Fundamentals.Model.DatabaseConnection.DatabaseConnection))
+            RecordsOf(Of Fundamentals.Model.DatabaseConnection.DatabaseConnection)(Sub(r) Fundamentals.Model.DatabaseConnection.DatabaseConnection.Save(Provider, r), Function(p) Fundamentals.Model.DatabaseConnection.DatabaseConnection.Create(p), Function(r) r.Name)
         End Sub
     End Class
 End Namespace
@@ -557,19 +526,7 @@ Namespace UserInterface.Currency
             MyBase.New("@General_Currencies", Function(p) Fundamentals.Model.Currency.Currency.LoadAll(p))
             ShowColumns(Of Fundamentals.Model.Currency.Currency)("CurrencyCode", "CurrencyName", "Disabled", "IsQuoteCurrency")
             AllowEditing(True, "CurrencyCode", "CurrencyName", "Disabled", "IsQuoteCurrency")
-        End Sub
-
-        Protected Overrides Function NewRecord(provider As Fundamentals.Model.Provider) As Object
-            Return Fundamentals.Model.Currency.Currency.Create(provider)
-        End Function
-
-        Protected Overrides Function CheckRecord(record As Object) As String
-            If String.IsNullOrWhiteSpace(DirectCast(record, Fundamentals.Model.Currency.Currency).CurrencyCode) Then Return MandatoryMessage("@Currency_CurrencyCode")
-            Return Nothing
-        End Function
-
-        Protected Overrides Sub SaveRecord(record As Object)
-            DirectCast(record, Fundamentals.Model.Currency.Currency).Save()
+            RecordsOf(Of Fundamentals.Model.Currency.Currency)(Sub(r) r.Save(), Function(p) Fundamentals.Model.Currency.Currency.Create(p), Function(r) r.CurrencyCode, "@Currency_CurrencyCode")
         End Sub
     End Class
 End Namespace
@@ -583,19 +540,7 @@ Namespace UserInterface.APIManager
             MyBase.New("@General_APIManager", Function(p) Fundamentals.Model.API.APIApplication.LoadAll(p))
             ShowColumns(Of Fundamentals.Model.API.APIApplication)("Name", "IsActive", "ApiKey", "CreatedByName")
             AllowEditing(True, "Name", "IsActive")
-        End Sub
-
-        Protected Overrides Function NewRecord(provider As Fundamentals.Model.Provider) As Object
-            Return Fundamentals.Model.API.APIApplication.Create(provider)
-        End Function
-
-        Protected Overrides Function CheckRecord(record As Object) As String
-            If String.IsNullOrWhiteSpace(DirectCast(record, Fundamentals.Model.API.APIApplication).Name) Then Return Forms.ModelListForm.MandatoryMessage("@General_Name")
-            Return Nothing
-        End Function
-
-        Protected Overrides Sub SaveRecord(record As Object)
-            DirectCast(record, Fundamentals.Model.API.APIApplication).Save()
+            RecordsOf(Of Fundamentals.Model.API.APIApplication)(Sub(r) r.Save(), Function(p) Fundamentals.Model.API.APIApplication.Create(p), Function(r) r.Name)
         End Sub
     End Class
 End Namespace
@@ -634,15 +579,7 @@ Namespace UserInterface.Search
                                                        .SelectMany(Function(t) Fundamentals.Model.SearchCriteria.LoadByType(p, t)).ToList())
             ShowColumns(Of Fundamentals.Model.SearchCriteria)("Name", "SearchCriteriaType", "Shared")
             AllowEditing(False, "Name", "Shared")
-        End Sub
-
-        Protected Overrides Function CheckRecord(record As Object) As String
-            If String.IsNullOrWhiteSpace(DirectCast(record, Fundamentals.Model.SearchCriteria).Name) Then Return Forms.ModelListForm.MandatoryMessage("@General_Name")
-            Return Nothing
-        End Function
-
-        Protected Overrides Sub SaveRecord(record As Object)
-            DirectCast(record, Fundamentals.Model.SearchCriteria).Save()
+            RecordsOf(Of Fundamentals.Model.SearchCriteria)(Sub(r) r.Save(), mandatory:=Function(r) r.Name)
         End Sub
     End Class
 End Namespace
@@ -658,25 +595,17 @@ Namespace UserInterface.ContextMenu
             MenuType = If(tableId = Fundamentals.Enums.TableId.Document, Fundamentals.Enums.UserDefinedMenuType.DocumentMenu, Fundamentals.Enums.UserDefinedMenuType.FileMenu)
             ShowColumns(Of Fundamentals.Model.Menu.UserDefinedMenu)("Title")
             AllowEditing(True, "Title")
+            RecordsOf(Of Fundamentals.Model.Menu.UserDefinedMenu)(Sub(r) Fundamentals.Model.Menu.UserDefinedMenu.Save(Provider, r), AddressOf NewMenu, Function(r) r.Title)
         End Sub
 
         ''' <summary>The kind of menus the editor lists and adds.</summary>
         Public ReadOnly Property MenuType As Fundamentals.Enums.UserDefinedMenuType
 
-        Protected Overrides Function NewRecord(provider As Fundamentals.Model.Provider) As Object
+        Private Function NewMenu(provider As Fundamentals.Model.Provider) As Fundamentals.Model.Menu.UserDefinedMenu
             Dim menu As Fundamentals.Model.Menu.UserDefinedMenu = Fundamentals.Model.Menu.UserDefinedMenu.Create(provider)
             menu.Type = MenuType
             Return menu
         End Function
-
-        Protected Overrides Function CheckRecord(record As Object) As String
-            If String.IsNullOrWhiteSpace(DirectCast(record, Fundamentals.Model.Menu.UserDefinedMenu).Title) Then Return Forms.ModelListForm.MandatoryMessage("@General_Name")
-            Return Nothing
-        End Function
-
-        Protected Overrides Sub SaveRecord(record As Object)
-            Fundamentals.Model.Menu.UserDefinedMenu.Save(Provider, DirectCast(record, Fundamentals.Model.Menu.UserDefinedMenu))
-        End Sub
     End Class
 End Namespace
 
@@ -711,10 +640,7 @@ Namespace UserInterface.User
             MyBase.New("@General_BlockedUsers", Function(p) Fundamentals.Model.Users.User.LoadAll(p).Where(Function(u) u.Blocked).ToList())
             ShowColumns(Of Fundamentals.Model.Users.User)("Account", "UserName", "Blocked")
             AllowEditing(False, "Blocked")
-        End Sub
-
-        Protected Overrides Sub SaveRecord(record As Object)
-            DirectCast(record, Fundamentals.Model.Users.User).Save()
+            RecordsOf(Of Fundamentals.Model.Users.User)(Sub(r) r.Save())
         End Sub
     End Class
 End Namespace
@@ -728,19 +654,7 @@ Namespace UserInterface.User
             MyBase.New("@Users_Users", Function(p) Fundamentals.Model.Users.User.LoadAll(p))
             ShowColumns(Of Fundamentals.Model.Users.User)("Account", "UserName", "FirstName", "LastName", "Initials", "Title", "Department", "Company", "Disabled")
             AllowEditing(True, "Account", "UserName", "FirstName", "LastName", "Initials", "Title", "Department", "Company", "Disabled")
-        End Sub
-
-        Protected Overrides Function NewRecord(provider As Fundamentals.Model.Provider) As Object
-            Return Fundamentals.Model.Users.User.Create(provider)
-        End Function
-
-        Protected Overrides Function CheckRecord(record As Object) As String
-            If String.IsNullOrWhiteSpace(DirectCast(record, Fundamentals.Model.Users.User).Account) Then Return MandatoryMessage("@General_Account")
-            Return Nothing
-        End Function
-
-        Protected Overrides Sub SaveRecord(record As Object)
-            DirectCast(record, Fundamentals.Model.Users.User).Save()
+            RecordsOf(Of Fundamentals.Model.Users.User)(Sub(r) r.Save(), Function(p) Fundamentals.Model.Users.User.Create(p), Function(r) r.Account, "@General_Account")
         End Sub
     End Class
 End Namespace
@@ -757,6 +671,7 @@ Namespace UserInterface.OU
             MyBase.New("@OrganizationalUnit", AddressOf LoadAllLevels)
             ShowColumns(Of Fundamentals.Model.OrganizationalUnit)("Name", "Description", "Path")
             AllowEditing(True, "Name", "Description")
+            RecordsOf(Of Fundamentals.Model.OrganizationalUnit)(Sub(r) r.Save(), AddressOf NewUnit, Function(r) r.Name)
         End Sub
 
         Private Shared Function LoadAllLevels(provider As Fundamentals.Model.Provider) As IEnumerable
@@ -770,21 +685,12 @@ Namespace UserInterface.OU
             Return result
         End Function
 
-        Protected Overrides Function NewRecord(provider As Fundamentals.Model.Provider) As Object
+        Private Function NewUnit(provider As Fundamentals.Model.Provider) As Fundamentals.Model.OrganizationalUnit
             Dim unit As Fundamentals.Model.OrganizationalUnit = Fundamentals.Model.OrganizationalUnit.Create(provider)
             Dim parent As Fundamentals.Model.OrganizationalUnit = TryCast(SelectedRecord, Fundamentals.Model.OrganizationalUnit)
             If parent IsNot Nothing Then unit.ParentId = parent.OrganizationalUnitId
             Return unit
         End Function
-
-        Protected Overrides Function CheckRecord(record As Object) As String
-            If String.IsNullOrWhiteSpace(DirectCast(record, Fundamentals.Model.OrganizationalUnit).Name) Then Return MandatoryMessage("@General_Name")
-            Return Nothing
-        End Function
-
-        Protected Overrides Sub SaveRecord(record As Object)
-            DirectCast(record, Fundamentals.Model.OrganizationalUnit).Save()
-        End Sub
     End Class
 End Namespace
 
@@ -797,19 +703,7 @@ Namespace UserInterface.Forms
             MyBase.New("@General_DocumentType", Function(p) Fundamentals.Model.DocumentType.LoadAll(p))
             ShowColumns(Of Fundamentals.Model.DocumentType)("Name", "DefaultNameFormat", "DisableMerge")
             AllowEditing(True, "Name", "DefaultNameFormat", "DisableMerge")
-        End Sub
-
-        Protected Overrides Function NewRecord(provider As Fundamentals.Model.Provider) As Object
-            Return Fundamentals.Model.DocumentType.Create(provider)
-        End Function
-
-        Protected Overrides Function CheckRecord(record As Object) As String
-            If String.IsNullOrWhiteSpace(DirectCast(record, Fundamentals.Model.DocumentType).Name) Then Return MandatoryMessage("@General_Name")
-            Return Nothing
-        End Function
-
-        Protected Overrides Sub SaveRecord(record As Object)
-            DirectCast(record, Fundamentals.Model.DocumentType).Save()
+            RecordsOf(Of Fundamentals.Model.DocumentType)(Sub(r) r.Save(), Function(p) Fundamentals.Model.DocumentType.Create(p), Function(r) r.Name)
         End Sub
     End Class
 End Namespace
