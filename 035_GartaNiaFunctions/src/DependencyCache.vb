@@ -49,7 +49,7 @@ Public Class DependencyCache
         Case NodeType.OrganizationalUnitFolder : bRet = HierachyItems.Organization.OrganizationalUnitFolder.InUse(provider, id)
         Case NodeType.File : bRet = Fundamentals.Model.File.InUse(provider, id)
         Case NodeType.TaxonomyItem : bRet = HierachyItems.Taxonomy.Item.InUse(provider, id)
-        Case NodeType.Form : bRet = MetaForms.Form.InUse(provider, id)
+        Case NodeType.Form, NodeType.MetaFormView : bRet = MetaForms.Form.InUse(provider, id)
         Case NodeType.MetaDataField : bRet = MetaForms.Field.InUse(provider, id)
         ' All template and form configuration node types are answered by the template folder
         ' check.

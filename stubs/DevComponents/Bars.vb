@@ -267,7 +267,12 @@ Namespace DevComponents.DotNetBar
             ItemHost.Fill(_strip, all)
             If _selected Is Nothing Then
                 Dim first = _items.OfType(Of RibbonTabItem)().FirstOrDefault(Function(t) t.Visible)
-                If first IsNot Nothing Then first.Checked = True
+                ' Selected before the tab is checked: the handlers of the tab's CheckedChanged that
+                ' ran before the ribbon's own find the ribbon's selected tab set, as in the library.
+                If first IsNot Nothing Then
+                    _selected = first
+                    first.Checked = True
+                End If
             End If
         End Sub
 

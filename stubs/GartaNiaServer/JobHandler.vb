@@ -231,6 +231,10 @@ Partial Public Class JobHandler
                  "SaveLinkedPicture", "SaveThumbLinkedPicture", "DeleteLinkedPictureByRecordId"
                 Return RunAdministrationJob(name, p, caller)
 
+            ' ---- the forms explorer: the form designer's forms (JobHandler.Forms.vb) ----
+            Case "MetaForm_FormLoadByParentId", "MetaForm_FieldLoadByType", "MetaForm_InUse", "FormFolder_Save"
+                Return RunFormsJob(name, p, caller)
+
             ' ---- what the user may do on a record (JobHandler.Permission.vb) ----
             Case "LoadPermission", "HasPermission"
                 Return RunPermissionJob(name, p, caller)

@@ -56,10 +56,42 @@ Namespace UserInterface.MetaForm
     End Class
 
     ''' <summary>
-    ''' Lists the forms of the selected form folder.
+    ''' An explorer that lists the items under a node of a tree (the forms explorer's trees): setting
+    ''' Node lists its items (LoadItems), RefreshGrid lists them again.
+    ''' </summary>
+    Public MustInherit Class NodeItemsExplorer(Of T As Class)
+        Inherits BaseClasses.ItemGridExplorer(Of T)
+
+        Private _Node As Fundamentals.Model.Nodes.NodeBase
+
+        Public Property Node As Fundamentals.Model.Nodes.NodeBase
+            Get
+                Return _Node
+            End Get
+            Set(value As Fundamentals.Model.Nodes.NodeBase)
+                _Node = value
+                RefreshGrid()
+            End Set
+        End Property
+
+        ''' <summary>The items under node.</summary>
+        Protected MustOverride Function LoadItems(provider As Fundamentals.Model.Provider, node As Fundamentals.Model.Nodes.NodeBase) As IEnumerable(Of T)
+
+        ''' <summary>Lists the items under Node again.</summary>
+        Public Sub RefreshGrid()
+            If _Node Is Nothing OrElse Common.MyApplication.Provider Is Nothing Then
+                SetItems(Nothing)
+                Return
+            End If
+            SetItems(LoadItems(Common.MyApplication.Provider, _Node))
+        End Sub
+    End Class
+
+    ''' <summary>
+    ''' Lists the forms of the selected form folder (as the forms explorer sets it when another folder is selected).
     ''' </summary>
     Public Class MetaFormExplorer
-        Inherits BaseClasses.ItemGridExplorer(Of MetaFormItem)
+        Inherits NodeItemsExplorer(Of MetaFormItem)
 
         Public Event GridSelectionChanged(item As MetaFormItem, node As DevComponents.AdvTree.Node)
         Public Event GridDoubleClick(item As MetaFormItem, node As DevComponents.AdvTree.Node)
@@ -68,14 +100,12 @@ Namespace UserInterface.MetaForm
 
         Public Sub New(node As Fundamentals.Model.Nodes.NodeBase, treeNode As DevComponents.AdvTree.Node, tree As UI.GartaniaTreeView.GartaniaTreeView)
             _Tree = tree
-            Me.Node = node
             MetaFormTreeNode = treeNode
             AddColumn("ItemName", "@General_Name", True)
             AddColumn("Type", "@General_Type")
-            RefreshGrid()
+            Me.Node = node
         End Sub
 
-        Public Property Node As Fundamentals.Model.Nodes.NodeBase
         Public Property MetaFormTreeNode As DevComponents.AdvTree.Node
 
         Public ReadOnly Property MetaFormTreeExplorerDataGridView As DevComponents.DotNetBar.Controls.DataGridViewX
@@ -84,14 +114,9 @@ Namespace UserInterface.MetaForm
             End Get
         End Property
 
-        ''' <summary>Lists the forms under Node again.</summary>
-        Public Sub RefreshGrid()
-            If Node Is Nothing OrElse Common.MyApplication.Provider Is Nothing Then
-                SetItems(Nothing)
-                Return
-            End If
-            SetItems(Fundamentals.Model.MetaForms.Form.LoadByParentId(Common.MyApplication.Provider, Node.Id).Select(Function(f) New MetaFormItem(f)))
-        End Sub
+        Protected Overrides Function LoadItems(provider As Fundamentals.Model.Provider, node As Fundamentals.Model.Nodes.NodeBase) As IEnumerable(Of MetaFormItem)
+            Return Fundamentals.Model.MetaForms.Form.LoadByParentId(provider, node.Id).Select(Function(f) New MetaFormItem(f))
+        End Function
 
         ''' <summary>Selects the row of the form.</summary>
         Public Sub SelectGridItem(formId As Integer)
@@ -138,13 +163,12 @@ Namespace UserInterface.MetaField
     ''' Lists the fields of the selected field folder.
     ''' </summary>
     Public Class MetaFieldExplorer
-        Inherits BaseClasses.ItemGridExplorer(Of MetaFieldItem)
+        Inherits MetaForm.NodeItemsExplorer(Of MetaFieldItem)
 
         Public Event GridSelectionChanged(item As MetaFieldItem, node As DevComponents.AdvTree.Node)
         Public Event GridDoubleClick(item As MetaFieldItem, node As DevComponents.AdvTree.Node)
 
         Private ReadOnly _Tree As UI.GartaniaTreeView.GartaniaTreeView
-        Private _Node As Fundamentals.Model.Nodes.NodeBase
 
         Public Sub New(node As Fundamentals.Model.Nodes.NodeBase, treeNode As DevComponents.AdvTree.Node, tree As UI.GartaniaTreeView.GartaniaTreeView)
             _Tree = tree
@@ -155,30 +179,15 @@ Namespace UserInterface.MetaField
 
         Public Property MetaFieldTreeNode As DevComponents.AdvTree.Node
 
-        ''' <summary>The field folder whose fields are listed; setting lists them.</summary>
-        Public Property Node As Fundamentals.Model.Nodes.NodeBase
-            Get
-                Return _Node
-            End Get
-            Set(value As Fundamentals.Model.Nodes.NodeBase)
-                _Node = value
-                RefreshGrid()
-            End Set
-        End Property
-
         Public ReadOnly Property MetaFieldTreeExplorerDataGridView As DevComponents.DotNetBar.Controls.DataGridViewX
             Get
                 Return MainGrid
             End Get
         End Property
 
-        Public Sub RefreshGrid()
-            If _Node Is Nothing OrElse Common.MyApplication.Provider Is Nothing Then
-                SetItems(Nothing)
-                Return
-            End If
-            SetItems(Fundamentals.Model.Nodes.DesignerFieldNode.LoadTreeLevel(Common.MyApplication.Provider, _Node.Id, _Node.NodeType).Select(Function(n) New MetaFieldItem(n)))
-        End Sub
+        Protected Overrides Function LoadItems(provider As Fundamentals.Model.Provider, node As Fundamentals.Model.Nodes.NodeBase) As IEnumerable(Of MetaFieldItem)
+            Return Fundamentals.Model.Nodes.DesignerFieldNode.LoadTreeLevel(provider, node.Id, node.NodeType).Select(Function(n) New MetaFieldItem(n))
+        End Function
 
         Protected Overrides Sub OnGridSelectionChanged()
             RaiseEvent GridSelectionChanged(SelectedItem, MetaFieldTreeNode)

@@ -1,6 +1,6 @@
 ' The actions the main window builds for form data, favourite folders, form folders and user
-' defined menus (GartaNiaExplorer.70/.79/.80.vb), written from those callers: what the action
-' carries beyond ActionBase.
+' defined menus (GartaNiaExplorer.69/.70/.79/.80.vb), written from those callers: what the action
+' carries beyond ActionBase, and the form folder's job.
 
 Namespace ActionModel
 
@@ -17,6 +17,26 @@ Namespace ActionModel
     Partial Public Class FormFolderAction
         ''' <summary>The form folder the job works on (e.g. the one to delete).</summary>
         Public Property CurrentFormFolder As Global.GartaNia.Fundamentals.Model.WFForm.FormFolder
+
+        ''' <summary>
+        ''' CreateFormFolder asks for the new form folder's name and saves the folder under the node
+        ''' Id/Type, which the tree then shows; the saved folder is left in CurrentFormFolder (its id
+        ''' in ActionId). No name given: nothing is made.
+        ''' </summary>
+        Protected Overrides Function ExecuteJob() As System.Windows.Forms.DialogResult
+            If Job <> Global.GartaNia.Fundamentals.Enums.Job.CreateFormFolder Then Return System.Windows.Forms.DialogResult.Cancel
+            Dim name As String = InputBox(Client.Label.GetLabel("@General_Name"), Client.Label.GetLabel("@General_NewFormFolder"))
+            If String.IsNullOrWhiteSpace(name) Then Return System.Windows.Forms.DialogResult.Cancel
+            Dim folder As Global.GartaNia.Fundamentals.Model.WFForm.FormFolder = Global.GartaNia.Fundamentals.Model.WFForm.FormFolder.Create(Common.MyApplication.Provider)
+            folder.Name = name.Trim()
+            folder.ParentId = Id
+            folder.ParentType = Type
+            folder.Save()
+            CurrentFormFolder = folder
+            ActionId = folder.FormFolderId
+            ActionTree.RefreshChildren(Tree, Id, Type)
+            Return System.Windows.Forms.DialogResult.OK
+        End Function
     End Class
 
     Partial Public Class UserDefinedMenuAction

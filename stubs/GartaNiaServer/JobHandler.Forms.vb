@@ -1,0 +1,46 @@
+' Stands in for the jobs of the GartaNia application server that the client's forms explorer sends
+' (the form designer opened from the administration panel) and its organisation tree sends for form
+' folders: the forms of a designer's form folder (a group of the designer's tree, whose nodes the
+' data's nodes hold) and the fields of a type are read from the Form and Field records of the data
+' file, in the element form the client's model (MetaForms.Form, Field) writes; a new form folder (WFForm.FormFolder) is kept as a record
+' and as a node under its parent in the tree.
+Partial Public Class JobHandler
+
+    ''' <summary>
+    ''' The forms explorer's jobs of RunJob's Select.
+    ''' </summary>
+    Private Function RunFormsJob(ByVal name As String, ByVal p As Dictionary(Of String, String), ByVal caller As CallContext) As String
+        Select Case name
+            Case "MetaForm_FormLoadByParentId"
+                Return ListAnswer(_Data.Records("Form").Where(Function(r) CStr(r.Attribute("parentId")) = P_(p, "parentId")).
+                                  OrderBy(Function(r) CStr(r.Attribute("name")), StringComparer.CurrentCultureIgnoreCase))
+            Case "MetaForm_FieldLoadByType"
+                Return ListAnswer(_Data.Records("Field").Where(Function(r) CStr(r.Attribute("type")) = P_(p, "type")))
+            Case "MetaForm_InUse"
+                ' In use: data filled in on the form is kept.
+                Return _Data.Records("FormData").Any(Function(r) CStr(r.Attribute("formId")) = P_(p, "formId")).ToString()
+            Case "FormFolder_Save"
+                Return SaveFormFolder(FirstObject(P_(p, "formFolder")), caller).ToString()
+        End Select
+        Return Nothing
+    End Function
+
+    Private Const NODETYPE_FORMFOLDER As Integer = 52
+
+    ''' <summary>Saves the form folder (a new one gets the next id of the tree's form folders and its node); its id.</summary>
+    Private Function SaveFormFolder(ByVal folder As XElement, ByVal caller As CallContext) As Integer
+        Dim name As String = If(CStr(folder.Attribute("name")), "").Trim()
+        If name.Length = 0 Then Throw New ArgumentException("A form folder must have a name.", "formFolder")
+        Dim id As Integer = CInt(If(CStr(folder.Attribute("formFolderId")), "0"))
+        If id > 0 Then Return StoreRecord(folder, "formFolderId")
+        Stamp(folder, caller, True)
+        id = NextNodeId(NODETYPE_FORMFOLDER, "FormFolder")
+        folder.SetAttributeValue("formFolderId", id)
+        _Data.AddRecord(folder)
+        _Data.AddNode(New XElement("FormFolder", New XAttribute("id", id), New XAttribute("name", name), New XAttribute("parent", CStr(folder.Attribute("parentId"))),
+                                   New XAttribute("parentNodeType", CStr(folder.Attribute("parentType"))), New XAttribute("nodeType", NODETYPE_FORMFOLDER),
+                                   New XAttribute("FileID", If(CStr(folder.Attribute("fileId")), "0")), New XAttribute("fileStatusId", "0"), New XAttribute("parentFileIsLocked", "0")))
+        Return id
+    End Function
+
+End Class
