@@ -35,6 +35,76 @@ Public Class AddressBookTests
         Assert.Equal(6, Records(data, "Company").Count + Records(data, "Person").Count)
     End Sub
 
+    ''' <summary>
+    ''' The register's settings (703-705) name its stand-in: an unknown number gets the client's
+    ''' message; a known one offers the company and its production unit, and the company chosen is
+    ''' saved with the register's address.
+    ''' </summary>
+    <Fact>
+    Public Sub AddressBook_CreatesACompanyFromTheCvrRegister()
+        Dim register = StartRegister()
+        Try
+            Dim data = DataWithRegister(register.Item2)
+            Dim output = Run("AddressBookCvr", data)
+            Assert.Contains("unknown number: @AddressBook_NoContactWasFound: @Adressbook_SearchFoundNoMatchingresults", output)
+            Assert.Contains("register: Nordby Byg ApS, Havnegade 12B, 2 8000 Aarhus C Danmark | Nordby Byg Værksted, Industrivej 7 8200 Aarhus N Danmark", output)
+            Assert.Contains("after import: Havn Shipping A/S, Nordby Byg ApS, Anne Berg, Bo Holm", output)
+            Dim company = Records(data, "Company").Single(Function(c) CStr(c.Attribute("cVR")) = "11223344")
+            Assert.Equal({"Nordby Byg ApS", "1"}, {"displayName", "contactTypeId"}.Select(Function(a) CStr(company.Attribute(a))))
+            Dim address = company.Element("addresses").Elements().Single()
+            Assert.Equal({"Havnegade 12B, 2", "8000", "Aarhus C"}, {"street", "zipCode", "city"}.Select(Function(a) CStr(address.Attribute(a))))
+        Finally
+            If Not register.Item1.HasExited Then register.Item1.Kill()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A company with production units makes several register calls in one process; each gets its
+    ''' answer while the process keeps the framework's two connections to the register (the client
+    ''' raises its own limit, other programs do not): 006 closes each response.
+    ''' </summary>
+    <Fact>
+    Public Sub CvrRegister_AnswersEveryCallOfOneProcess()
+        Dim register = StartRegister()
+        Dim port = ServerStandIn.FreePort()
+        Dim server = ServerStandIn.Start(port, DataWithRegister(register.Item2))
+        Try
+            Global.GartaNia.ApplicationContext.CreateWebServerApplicationContext("http://127.0.0.1:" & port, "http://127.0.0.1:" & port)
+            Dim provider = Fundamentals.Model.Providers.WebService.Provider.Create(Fundamentals.Model.Session.WebServiceSession.Create())
+            Fundamentals.Model.Settings.SharedProvider = provider
+            Fundamentals.Model.Settings.AllSettings = Nothing
+            Net.ServicePointManager.FindServicePoint(New Uri("http://127.0.0.1:" & register.Item2)).ConnectionLimit = 2
+            Dim result As Gartania.CVRApi.CVRApiFunctions.RequestResult
+            Dim call3 = Task.Run(Function() Gartania.CVRApi.CVRApiFunctions.GetContactListByCVR(provider, "11223344", result, True))
+            Assert.True(call3.Wait(60000), "the register calls did not end")
+            Assert.Equal(Gartania.CVRApi.CVRApiFunctions.RequestResult.Success, result)
+            Assert.Equal(2, call3.Result.Count)
+        Finally
+            If Not server.HasExited Then server.Kill()
+            If Not register.Item1.HasExited Then register.Item1.Kill()
+        End Try
+    End Sub
+
+    ''' <summary>Starts the CVR register stand-in (user and password "cvr") on a free port.</summary>
+    Private Shared Function StartRegister() As Tuple(Of Process, Integer)
+        Dim port = ServerStandIn.FreePort()
+        Dim register = Process.Start(New ProcessStartInfo("mono", $"""{Path.Combine(ServerStandIn.Folder, "..", "CVRRegister", "bin", "Debug", "CVRRegister.exe")}"" {port} cvr cvr") With {
+            .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True})
+        Threading.Thread.Sleep(1500)
+        Return Tuple.Create(register, port)
+    End Function
+
+    ''' <summary>A copy of the stand-in's data whose register settings (703-705) name the register on port.</summary>
+    Private Shared Function DataWithRegister(port As Integer) As String
+        Dim data = ServerStandIn.CopyData()
+        Dim document = XDocument.Load(data)
+        For Each setting In {Tuple.Create("703", "http://127.0.0.1:" & port), Tuple.Create("704", "cvr"), Tuple.Create("705", "cvr")}
+            document.Root.Element("settings").Add(New XElement("Value", New XAttribute("setting", setting.Item1), New XAttribute("value", setting.Item2), New XAttribute("userValue", ""), New XAttribute("allowUserSetting", "0")))
+        Next
+        document.Save(data)
+        Return data
+    End Function
+
     ''' <summary>Runs the job in the client against a stand-in on data; what the client printed.</summary>
     Private Shared Function Run(job As String, data As String) As String
         Dim port = ServerStandIn.FreePort()
@@ -97,6 +167,28 @@ Public Module AddressBookCreateTry
         AddressBookTry.Fill(explorer, window, "_NameBox", "Havn Shipping & Logistics A/S")
         AddressBookTry.SaveAndWaitClosed(explorer, window)
         AddressBookTry.PrintRows(explorer, "after edit")
+    End Sub
+End Module
+
+''' <summary>
+''' Creates a company from the CVR register (the register's settings point at its stand-in): first an
+''' unknown number (the client's message), then a known one with production units; prints what the
+''' register offered and the list after.
+''' </summary>
+Public Module AddressBookCvrTry
+    Public Sub Run(explorer As Form)
+        AddressBookTry.Open(explorer)
+        AddressBookTry.SelectContactType(explorer, "Customers")
+        Dim dialog = AddressBookTry.OpenWindow(explorer, "ABCreateCompanyFromCVRButtonItem", "CVRCompanyPickerDialog")
+        AddressBookTry.Fill(explorer, dialog, "_CvrBox", "99999999")
+        dialog.BeginInvoke(New MethodInvoker(Sub() CType(AddressBookTry.Field(dialog, "_SearchButton"), Button).PerformClick()))
+        Console.WriteLine("unknown number: " & AddressBookTry.CloseMessage(explorer))
+        AddressBookTry.Fill(explorer, dialog, "_CvrBox", "11223344")
+        AddressBookTry.OnUi(explorer, Sub() CType(AddressBookTry.Field(dialog, "_SearchButton"), Button).PerformClick())
+        Console.WriteLine("register: " & AddressBookTry.OnUi(explorer, Function() String.Join(" | ", CType(AddressBookTry.Field(dialog, "_FoundList"), ListBox).Items.Cast(Of Object)())))
+        AddressBookTry.OnUi(explorer, Sub() CType(AddressBookTry.Field(dialog, "_OkButton"), Button).PerformClick())
+        AddressBookTry.WaitClosed(dialog)
+        AddressBookTry.PrintRows(explorer, "after import")
     End Sub
 End Module
 
@@ -233,6 +325,16 @@ Public NotInheritable Class AddressBookTry
         Save(explorer, window)
         WaitClosed(window)
     End Sub
+
+    ''' <summary>Waits for the message box a job shows, closes it and returns its title and text.</summary>
+    Public Shared Function CloseMessage(explorer As Form) As String
+        Dim box = ExplorerTry.WaitForForm("MessageBoxForm")
+        Return OnUi(explorer, Function()
+                                  Dim text = box.Text & ": " & CStr(Member(box, "msgbox_text"))
+                                  box.Close()
+                                  Return text
+                              End Function)
+    End Function
 
     Public Shared Sub WaitClosed(window As Form)
         For i = 1 To 100

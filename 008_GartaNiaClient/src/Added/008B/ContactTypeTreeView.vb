@@ -10,12 +10,13 @@ Namespace UI.GartaniaTreeView
         Public Enum CurrentTypeNode
             None
             Root
-            GartaNiaRoot
             GartaNiaAddressBook
             ExternalAddressBook
             ContactType
-            ' The contact list (contact type) node: its grid lists the list's companies and persons.
+            ' The contact list (contact type) node: its grid lists the list's companies and persons
+            ' (the ribbon's checks name it Companies, its refresh GartaNiaRoot).
             Companies = ContactType
+            GartaNiaRoot = ContactType
             Company
             Persons
             ContactGroup
