@@ -1,4 +1,4 @@
-' Stands in for the job dispatcher of the GartaNia application server: reads the parameters of
+﻿' Stands in for the job dispatcher of the GartaNia application server: reads the parameters of
 ' the request XML the client's WebService provider writes (&lt;params&gt;&lt;param name=".." value=".."/&gt;...),
 ' runs the job from the data file and returns the answer text in the form the provider parses:
 ' "" for Nothing, plain text for numbers and flags, &lt;object&gt;&lt;Element .../&gt;&lt;/object&gt; for one
@@ -14,6 +14,7 @@ Partial Public Class JobHandler
     Private ReadOnly _Data As DataStore
     ' Sessions seen, by the InstanceGUID of the header: who used it and when.
     Private ReadOnly _Sessions As New Dictionary(Of String, DateTime)(StringComparer.OrdinalIgnoreCase)
+    Private ReadOnly _SessionUsers As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
 
     Public Sub New(ByVal data As DataStore)
         _Data = data
@@ -57,6 +58,7 @@ Partial Public Class JobHandler
                 answer = ExceptionAnswer("UserNotFoundException", refusal, refusal & " (WebService.PerformAuthentication)")
             Else
                 If Not String.IsNullOrEmpty(caller.InstanceGuid) Then _Sessions(caller.InstanceGuid) = DateTime.Now
+                If Not String.IsNullOrEmpty(caller.InstanceGuid) AndAlso Not String.IsNullOrEmpty(caller.UserName) Then _SessionUsers(caller.InstanceGuid) = caller.UserName.ToLowerInvariant()
                 answer = RunJob(name, p, caller)
             End If
         Catch ex As Exception
@@ -127,7 +129,10 @@ Partial Public Class JobHandler
             ' ---- licence seats: other sessions used within the last minutes ----
             Case "GetCountOtherActiveUser"
                 Dim since As DateTime = DateTime.Now.AddMinutes(-ACTIVE_SESSION_MINUTES)
-                Return _Sessions.Where(Function(s) s.Value >= since AndAlso Not String.Equals(s.Key, P_(p, "guid"), StringComparison.OrdinalIgnoreCase)).Count().ToString()
+                ' A user counts once, however many sessions it holds (each clone of a client's
+                ' provider opens a session of its own); a session without a user counts by itself.
+                Return _Sessions.Where(Function(s) s.Value >= since AndAlso Not String.Equals(s.Key, P_(p, "guid"), StringComparison.OrdinalIgnoreCase)).
+                    Select(Function(s) If(_SessionUsers.ContainsKey(s.Key), "user:" & _SessionUsers(s.Key), s.Key)).Distinct().Count().ToString()
 
             ' ---- the organisation tree, files and documents ----
             Case "NodeBase_LoadTreeLevel"
@@ -186,19 +191,45 @@ Partial Public Class JobHandler
             Case "User_LoadAll", "LoadThumbLinkedPictureByRecordId", "Load_DigitalPostSenderSystems_10716001", "LoadAllByUserId",
                  "CustomSendTo_Command_LoadAllByCurrentUserId", "SearchCriteria_LoadByType",
                  "Feature_LoadShownFeatures", "Feature_MarkFeatureShown", "AlertGetAlerts", "Alert_GetActiveDesktopAlertsCount",
-                 "LoadMostRecentlyUsedDocumentsAndFiles", "LoadMostRecentlyUsedDocuments", "UserDefinedMenu_LoadGlobalMenu"
+                 "LoadMostRecentlyUsedDocumentsAndFiles", "LoadMostRecentlyUsedDocuments", "UserDefinedMenu_LoadGlobalMenu", "UserDefinedMenu_LoadByTypeIdAndType"
                 Return RunExplorerJob(name, p, caller)
 
             ' ---- the items of the explorer grid under a tree node (JobHandler.Items.vb) ----
             Case "GetOrganizationHierachyByParent"
                 Return RunItemsJob(name, p, caller)
 
+            ' ---- the search: quick search, search tab, saved searches, contacts (JobHandler.Search.vb) ----
+            Case "GetOrganizationHierachySearch", "LoadDtSearchQueryValidationRuleAll", "Save_PreferencesPerUser", "NodeBase_GetTreePath",
+                 "LogUsageString", "ExplorerView_LoadByNodeType", "Search_PerformSearch", "Search_Criteria_LoadAllSharedForCurrentUser",
+                 "ExplorerView_LoadById", "Contact_Search", "LoadFilesByNumber"
+                Return RunSearchJob(name, p, caller)
+            ' ---- the client's document jobs: files, folders, documents and their versions (JobHandler.Documents.vb) ----
+            Case "Save", "FileFolder_Save"
+                Return RunDocumentJob(name, p, caller)
             ' ---- the address book: contact types, contacts, groups, letter mailing lists (JobHandler.AddressBook.vb) ----
             Case "ExplorerView_LoadByType", "ExplorerView_LoadById", "UserDefinedMenu_LoadByTypeIdAndType", "ExplorerViewUserRelation_GetRelationForUserAndNode", "ExplorerViewUserRelation_Save", "LoadAllContactType", "LoadAllInUseContactType", "Contact_LoadByContactTypeId", "Contact_LoadById", "Contact_LoadPersonsByCompanyId",
                  "Contact_LoadPrimaryPersonByCompanyId", "Contact_InUse", "Contact_Save", "Contact_Delete", "Contact_MultipleDelete", "DisableContact", "EnableContact",
                  "AttachPersonToCompany", "DeleteCompanyPersonRelation", "EnablePrimaryContact", "DisablePrimaryContact",
                  "Group_Model_LoadById", "User_LoadUsersByGroupId", "User_LoadByGroupId", "Group_CheckName", "Group_Save", "Group_AddUser", "Group_RemoveUser", "Group_Delete"
                 Return RunAddressBookJob(name, p, caller)
+            ' ---- the other tabs: tasks, alerts and subscriptions, agenda, journal, digital post, mail lists, publishing (JobHandler.Tabs.vb) ----
+            Case "LoadAllNotificationsByType", "LoadAllNotificationsByTypeAndUser", "LoadAllNotificationsByList", "LoadNotificationById", "SaveNotification",
+                 "DeleteNotification", "MoveTask", "TaskList_LoadById", "TaskList_Save", "TaskType_LoadById", "UserInformation_LoadById", "Group_LoadGroupsByUserIdWithParents",
+                 "JobSubscriptionSave", "JobSubscriptionLoadByObject", "JobSubscriptionGetAllByObject", "JobSubscriptionDelete",
+                 "Alert_LoadActive", "Alert_LoadNew", "AlertLoadActiveDesktopAlerts", "Alert_LoadCompleted", "Alert_LoadById", "Alert_Save", "Alert_Complete", "Alert_Delete",
+                 "Agenda_CommitteeSave", "Agenda_CommitteeLoadById", "Agenda_MeetingSave", "Agenda_MeetingLoadById", "Agenda_Meeting_LoadByCommitteeId",
+                 "Agenda_MeetingLoadUpcoming", "Agenda_MeetingLoadCompleted", "Agenda_CommitteeMemberLoadByCommitteeId", "AgendaItem_Save", "AgendaItem_LoadById", "GartaNia_Fundamentals_Provider_AgendaAttachment_Save",
+                 "GartaNia_Fundamentals_Provider_AgendaAttachment_LoadById", "GartaNia_Fundamentals_Provider_AgendaAttachment_LoadByAgendaItemId",
+                 "GetOrganizationHierachyByItemId", "LoadSearchQuery", "LoadMessagesByShipmentId"
+                Return RunTabsJob(name, p, caller)
+            ' ---- the administration windows: users, units, types, currencies, labels, menus, logs ... (JobHandler.Administration.vb) ----
+            Case "User_Save", "OrganizationalUnitLoadLevel", "OrganizationalUnitSave", "DocumentType_Save", "Currency_Command_LoadAll", "Currency_Command_Save",
+                 "LocalizationLabelSaveAllManualLabel", "LocalizationLabelSaveByAlias", "UserDefinedMenu_LoadByType", "UserDefinedMenu_Save",
+                 "LoadAllReports", "SaveReport", "WebHook_Save", "APIApplication_Save", "LoadAllCaseArchiveMappings", "SaveCaseArchiveMapping",
+                 "SearchCriteria_Save", "UserMobile_LoadAll", "UserMobile_Expire", "LoadLog", "SaveLog", "Log_Search_LoadLog", "PermissionLogLoadPermissionLog",
+                 "Save_PreferencesPerUser", "EmailAddress_Model_LoadByParent", "EmailAddress_Model_SaveList", "LoadLinkedPictureByRecordId",
+                 "SaveLinkedPicture", "SaveThumbLinkedPicture", "DeleteLinkedPictureByRecordId"
+                Return RunAdministrationJob(name, p, caller)
 
             ' ---- what the user may do on a record (JobHandler.Permission.vb) ----
             Case "LoadPermission", "HasPermission"

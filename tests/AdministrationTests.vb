@@ -1,0 +1,499 @@
+' The client's administration panel and the current user's own forms (issue 21), behind the licence
+' checks, signed in as demo (an administrator in the stand-in's data): each test runs one job in the
+' client's own process (ExplorerTry.RunInOwnProcess), working the main window's own buttons, and then
+' reads what the job printed and what the stand-in saved in its data file.
+Public Class AdministrationTests
+
+    Private Shared Function RunJob(job As String, ByRef data As XDocument) As String
+        Dim port = ServerStandIn.FreePort()
+        Dim dataFile = ServerStandIn.CopyData()
+        Dim server = ServerStandIn.Start(port, dataFile, ServerStandIn.LogTo("AdministrationTests.server.log"))
+        Try
+            Dim output = ExplorerTry.RunInOwnProcess(port, job)
+            data = XDocument.Load(dataFile)
+            Return output
+        Finally
+            If Not server.HasExited Then server.Kill()
+        End Try
+    End Function
+
+    Private Shared Function Records(data As XDocument, name As String) As IEnumerable(Of XElement)
+        Return data.Root.Element("records").Elements(name)
+    End Function
+
+    <Fact>
+    Public Sub SetUp_ListsUsersUnitsAndDocumentTypesSavesNewOnesAndRefusesAUserWithoutAccount()
+        Dim data As XDocument = Nothing
+        Dim output = RunJob("SetUp", data)
+        Assert.Contains("users: demo | second | former", output)
+        Assert.Contains("message: @General_FieldIsMandatory" & vbLf, output)
+        Assert.Contains("users after save: demo | second | former | clerk", output)
+        Assert.Contains("units after save: Example Ltd | Legal | Finance | Archive", output)
+        Assert.Contains("document types after save: General document | Invoice", output)
+        Dim clerk = data.Root.Element("users").Elements("account").Select(Function(a) a.Element("User")).Single(Function(u) CStr(u.Attribute("account")) = "clerk")
+        Assert.Equal("New Clerk", CStr(clerk.Attribute("userName")))
+        Dim archive = Records(data, "OrganizationalUnit").Single(Function(r) CStr(r.Attribute("name")) = "Archive")
+        Assert.Equal("1", CStr(archive.Attribute("parentId")))
+        Assert.Contains(data.Root.Element("nodes").Elements("OU"), Function(n) CStr(n.Attribute("name")) = "Archive" AndAlso CStr(n.Attribute("parent")) = "1")
+        Assert.Contains(Records(data, "DocumentType"), Function(r) CStr(r.Attribute("name")) = "Invoice")
+    End Sub
+
+    <Fact>
+    Public Sub Currencies_ListsTheStoredOnesRefusesOneWithoutACodeAndSavesItWithOne()
+        Dim data As XDocument = Nothing
+        Dim output = RunJob("Currencies", data)
+        Assert.Contains("currencies: DKK Danish krone | EUR Euro", output)
+        Assert.Contains("message: @General_FieldIsMandatory" & vbLf, output)
+        Assert.Contains("currencies after save: DKK Danish krone | EUR Euro | SEK Swedish krona", output)
+        Assert.Contains(Records(data, "Currency"), Function(r) CStr(r.Attribute("currencyCode")) = "SEK" AndAlso CStr(r.Attribute("currencyId")) = "3")
+    End Sub
+    <Fact>
+    Public Sub Settings_ShowsATypedSettingWithoutStoredValueAndSavesTheValueTheUserGivesIt()
+        Dim data As XDocument = Nothing
+        Dim output = RunJob("Settings", data)
+        Assert.Contains("CVR_User_Name: (empty)", output)
+        Assert.Contains("CVR_User_Name after reopening: registry-user", output)
+        Dim stored = data.Root.Element("settings").Elements("Value").Single(Function(v) CStr(v.Attribute("setting")) = "704")
+        Assert.Equal("registry-user", CStr(stored.Attribute("value")))
+    End Sub
+    <Fact>
+    Public Sub Labels_ShowsTheTextsOfEachLabelAndSavesTheCustomTextTheUserGives()
+        Dim data As XDocument = Nothing
+        Dim output = RunJob("Labels", data)
+        Assert.Contains("labels: @General_Currencies Valutaer | @Currency_CurrencyCode Valutakode", output)
+        Assert.Contains("labels after save: @General_Currencies Valutaer Møntsorter | @Currency_CurrencyCode Valutakode", output)
+        Dim label = Records(data, "Label").Single(Function(r) CStr(r.Attribute("alias")) = "@General_Currencies")
+        Assert.Contains(label.Descendants("CustomLabelItem"), Function(i) CStr(i.Attribute("text")) = "Møntsorter" AndAlso CStr(i.Attribute("language")) = "1")
+    End Sub
+
+    <Fact>
+    Public Sub MenusAndReports_ListTheirRecordsAndSaveWhatTheUserChangesOrAdds()
+        Dim data As XDocument = Nothing
+        Dim output = RunJob("MenusAndReports", data)
+        Assert.Contains("menus: Document tools DocumentMenu | File tools FileMenu", output)
+        Assert.Contains("document context menus after save: Document tools | Send to archive", output)
+        Assert.Contains("file context menus: File tools", output)
+        Assert.Contains("reports after save: Documents per file (monthly) True", output)
+        Assert.Contains(Records(data, "UserDefinedMenu"), Function(r) CStr(r.Attribute("title")) = "Send to archive" AndAlso CStr(r.Attribute("type")) = "0")
+        Assert.Contains(Records(data, "Report"), Function(r) CStr(r.Attribute("reportName")) = "Documents per file (monthly)")
+    End Sub
+
+    <Fact>
+    Public Sub ConnectionsAndIntegrations_ListTheirRecordsAndSaveWhatTheUserChangesOrAdds()
+        Dim data As XDocument = Nothing
+        Dim output = RunJob("Integrations", data)
+        Assert.Contains("database connections after save: Invoices 127.0.0.1 | Customers 127.0.0.1 | Archive db 127.0.0.1", output)
+        Assert.Contains("message: @General_FieldIsMandatory" & vbLf, output)
+        Assert.Contains("API applications after save: Intranet True | Portal True", output)
+        Assert.Contains("webhooks after save: Document created http://127.0.0.1/hooks/new-document", output)
+        Assert.Contains("archive mappings after save: Closed files | Old cases", output)
+        Assert.Contains("search templates after save: Contracts of this year", output)
+        Assert.Contains(Records(data, "DatabaseConnection"), Function(r) CStr(r.Attribute("name")) = "Archive db")
+        Assert.False(String.IsNullOrEmpty(CStr(Records(data, "APIApplication").Single(Function(r) CStr(r.Attribute("name")) = "Portal").Attribute("apiKey"))))
+        Assert.Contains(Records(data, "WebHook"), Function(r) CStr(r.Attribute("url")) = "http://127.0.0.1/hooks/new-document")
+        Assert.Contains(Records(data, "CaseArchiveMapping"), Function(r) CStr(r.Attribute("name")) = "Old cases")
+        Assert.Contains(Records(data, "SearchCriteria"), Function(r) CStr(r.Attribute("name")) = "Contracts of this year")
+    End Sub
+
+    <Fact>
+    Public Sub LogsUsersAndLicence_ShowTheirRecordsUnblockAUserSignOutADeviceAndListTheLicencesModules()
+        Dim data As XDocument = Nothing
+        Dim output = RunJob("LogsAndUsers", data)
+        Assert.Contains("log: Demo User Lease agreement", output)
+        Assert.Contains("search log: Demo User lease 2", output)
+        Assert.Contains("permission log: Demo User Demo User Case handler", output)
+        Assert.Contains("blocked users: former", output)
+        Assert.Contains("blocked users after save: " & vbLf, output)
+        Assert.Contains("mobile devices: demo phone-demo", output)
+        Assert.Contains("mobile devices after delete: " & vbLf, output)
+        Assert.Contains("licence modules: Concurrent users 5 | External users 5 |", output)
+        Assert.Equal("0", CStr(data.Root.Element("users").Elements("account").Select(Function(a) a.Element("User")).Single(Function(u) CStr(u.Attribute("account")) = "former").Attribute("blocked")).Replace("False", "0"))
+    End Sub
+
+    <Fact>
+    Public Sub CurrentUser_SavesTheEmailAddressPictureAndHomeDirectoryTheBasicSettingsThenShow()
+        Dim data As XDocument = Nothing
+        Dim output = RunJob("CurrentUser", data)
+        Assert.Contains("basic settings after e-mail: Demo User demo@example.org", output)
+        Assert.Contains("basic settings picture after save: 72x72 of the saved picture", output)
+        Assert.Contains("home directory form closed: True", output)
+        Assert.Contains(Records(data, "EmailAddress"), Function(r) CStr(r.Attribute("address")) = "demo@example.org" AndAlso CStr(r.Attribute("tableId")) = "9" AndAlso CStr(r.Attribute("recordId")) = "1")
+        Dim picture = Records(data, "LinkedPicture").Single(Function(r) CStr(r.Attribute("tableId")) = "9" AndAlso CStr(r.Attribute("recordId")) = "1")
+        Assert.False(String.IsNullOrEmpty(CStr(picture.Attribute("thumbPicture"))))
+        Assert.Equal("/tmp/demo-home", CStr(data.Root.Element("users").Elements("account").Select(Function(a) a.Element("User")).Single(Function(u) CStr(u.Attribute("account")) = "demo").Attribute("homeDirectory")))
+    End Sub
+End Class
+
+''' <summary>
+''' What the administration jobs share: the panel's buttons, the list windows' grids and buttons, and
+''' the message box a job waits for. Everything on a form runs on its UI thread.
+''' </summary>
+Public Module AdministrationTry
+
+    Private ReadOnly Flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
+
+    ''' <summary>Clicks the administration panel's button (it opens a modal window: the click is posted).</summary>
+    Public Sub ClickPanelButton(explorer As Windows.Forms.Form, buttonName As String)
+        Dim panel As Object = explorer.GetType().GetProperty("AdministrationPanel", Flags).GetValue(explorer)
+        Dim button = CType(panel.GetType().GetProperty(buttonName, Flags).GetValue(panel), DevComponents.DotNetBar.ButtonItem)
+        If Not CBool(explorer.Invoke(New Func(Of Boolean)(Function() button.Visible))) Then Console.WriteLine("hidden: " & buttonName)
+        explorer.BeginInvoke(New Windows.Forms.MethodInvoker(Sub() button.RaiseClick()))
+    End Sub
+
+    Public Function Grid(form As Windows.Forms.Form) As Windows.Forms.DataGridView
+        Return CType(form.GetType().GetField("Grid", Flags).GetValue(form), Windows.Forms.DataGridView)
+    End Function
+
+    ''' <summary>The values of the row's named cells, joined by a blank, a row each.</summary>
+    Public Function Rows(form As Windows.Forms.Form, ParamArray columns As String()) As String
+        Return OnUi(form, Function() String.Join(" | ", Enumerable.Range(0, Grid(form).Rows.Count).Select(Function(i) Grid(form).Rows(i)).
+            Select(Function(r) String.Join(" ", columns.Select(Function(c) Convert.ToString(r.Cells(c).Value)))).ToArray()))
+    End Function
+
+    ''' <summary>Types value into the named cell of the row, as the user does.</summary>
+    Public Sub SetCell(form As Windows.Forms.Form, row As Integer, column As String, value As Object)
+        OnUi(form, Sub()
+                       Dim cell = Grid(form).Rows(row).Cells(column)
+                       Grid(form).CurrentCell = cell
+                       cell.Value = value
+                   End Sub)
+    End Sub
+
+    ''' <summary>Clicks the form's button labelled text (posted: it may open a message box).</summary>
+    Public Sub ClickButton(form As Windows.Forms.Form, text As String)
+        Dim button = OnUi(form, Function() AllControls(form).OfType(Of Windows.Forms.Button)().First(Function(b) b.Text = text))
+        form.BeginInvoke(New Windows.Forms.MethodInvoker(Sub() button.PerformClick()))
+    End Sub
+
+    Public Function AllControls(control As Windows.Forms.Control) As IEnumerable(Of Windows.Forms.Control)
+        Return control.Controls.Cast(Of Windows.Forms.Control)().SelectMany(Function(c) {c}.Concat(AllControls(c))).ToList()
+    End Function
+
+    ''' <summary>Waits for a message box, prints its text ("message: ...") and closes it.</summary>
+    Public Sub PrintMessage()
+        Dim box = ExplorerTry.WaitForForm("MessageBoxForm")
+        Console.WriteLine("message: " & CStr(box.GetType().GetField("msgbox_text", Flags).GetValue(box)))
+        OnUi(box, Sub() box.Close())
+    End Sub
+
+    ''' <summary>
+    ''' Waits until the work on the form's thread has run (the clicks posted before it are done) and,
+    ''' for a list window, until its list shows (a window loads its list as it opens).
+    ''' </summary>
+    Public Sub Settle(form As Windows.Forms.Form)
+        Dim stopAt = DateTime.Now.AddSeconds(15)
+        Do
+            OnUi(form, Sub() Windows.Forms.Application.DoEvents())
+            Threading.Thread.Sleep(500)
+        Loop While form.GetType().GetField("Grid", Flags) IsNot Nothing AndAlso OnUi(form, Function() Grid(form).Rows.Count) = 0 AndAlso DateTime.Now < stopAt
+    End Sub
+End Module
+
+''' <summary>
+''' Set-up: the administration window's users (a new user saved without an account is refused, then
+''' saved with one), organisational units (a new unit under the first) and document types (a new one).
+''' </summary>
+Public Module SetUpTry
+    Public Sub Run(explorer As Windows.Forms.Form)
+        ClickPanelButton(explorer, "SetUpButtonItem")
+        Dim window = ExplorerTry.WaitForForm("AdministrationExplorer")
+        Dim users = ExplorerTry.WaitForForm("UsersForm")
+        Settle(users)
+        Console.WriteLine("users: " & Rows(users, "Account"))
+        ClickButton(users, "@General_New")
+        Settle(users)
+        ClickButton(users, "@General_Save")
+        PrintMessage()
+        SetCell(users, 3, "Account", "clerk")
+        SetCell(users, 3, "UserName", "New Clerk")
+        ClickButton(users, "@General_Save")
+        Settle(users)
+        Console.WriteLine("users after save: " & Rows(users, "Account"))
+
+        Dim tabs = CType(window.GetType().GetField("AdministrationTabControl", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public).GetValue(window), DevComponents.DotNetBar.TabControl)
+        OnUi(window, Sub() tabs.SelectedTab = tabs.Tabs.Cast(Of DevComponents.DotNetBar.TabItem)().First(Function(t) t.Name = "OrganizationalUnits"))
+        Dim units = ExplorerTry.WaitForForm("OrganizationalUnitsForm")
+        Settle(units)
+        OnUi(units, Sub() Grid(units).CurrentCell = Grid(units).Rows(0).Cells("Name"))
+        ClickButton(units, "@General_New")
+        Settle(units)
+        SetCell(units, 3, "Name", "Archive")
+        ClickButton(units, "@General_Save")
+        Settle(units)
+        Console.WriteLine("units after save: " & Rows(units, "Name"))
+
+        OnUi(window, Sub() tabs.SelectedTab = tabs.Tabs.Cast(Of DevComponents.DotNetBar.TabItem)().First(Function(t) t.Name = "DocumentTypes"))
+        Dim types = ExplorerTry.WaitForForm("DocumentTypesForm")
+        Settle(types)
+        ClickButton(types, "@General_New")
+        Settle(types)
+        SetCell(types, 1, "Name", "Invoice")
+        ClickButton(types, "@General_Save")
+        Settle(types)
+        Console.WriteLine("document types after save: " & Rows(types, "Name"))
+    End Sub
+End Module
+
+''' <summary>The currency manager: a new currency saved without a code is refused, then saved with one.</summary>
+Public Module CurrenciesTry
+    Public Sub Run(explorer As Windows.Forms.Form)
+        ClickPanelButton(explorer, "CurrencyManagerButtonItem")
+        Dim form = ExplorerTry.WaitForForm("CurrencyManagerForm")
+        Settle(form)
+        Console.WriteLine("currencies: " & Rows(form, "CurrencyCode", "CurrencyName"))
+        ClickButton(form, "@General_New")
+        Settle(form)
+        SetCell(form, 2, "CurrencyName", "Swedish krona")
+        ClickButton(form, "@General_Save")
+        PrintMessage()
+        SetCell(form, 2, "CurrencyCode", "SEK")
+        ClickButton(form, "@General_Save")
+        Settle(form)
+        Console.WriteLine("currencies after save: " & Rows(form, "CurrencyCode", "CurrencyName"))
+    End Sub
+End Module
+
+''' <summary>
+''' The settings window: the CVR register's account (704), stored nowhere, shows its type's default;
+''' the value typed into it is saved, and shown again when the window is opened anew.
+''' </summary>
+Public Module SettingsTry
+    Public Sub Run(explorer As Windows.Forms.Form)
+        ClickPanelButton(explorer, "SettingsButtonItem")
+        Dim form = ExplorerTry.WaitForForm("SettingExplorer")
+        Settle(form)
+        Console.WriteLine("CVR_User_Name: " & If(SettingValue(form), "(empty)"))
+        Dim grid = CType(form.GetType().GetField("_Grid", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(form), Windows.Forms.DataGridView)
+        OnUi(form, Sub() SettingRow(grid).Cells("Value").Value = "registry-user")
+        OnUi(form, Sub() form.Close())
+        ClickPanelButton(explorer, "SettingsButtonItem")
+        form = ExplorerTry.WaitForForm("SettingExplorer")
+        Settle(form)
+        Console.WriteLine("CVR_User_Name after reopening: " & If(SettingValue(form), "(empty)"))
+    End Sub
+
+    Private Function SettingRow(grid As Windows.Forms.DataGridView) As Windows.Forms.DataGridViewRow
+        Return Enumerable.Range(0, grid.Rows.Count).Select(Function(i) grid.Rows(i)).First(Function(r) CStr(r.Cells("Setting").Value) = "CVR_User_Name")
+    End Function
+
+    Private Function SettingValue(form As Windows.Forms.Form) As String
+        Dim grid = CType(form.GetType().GetField("_Grid", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(form), Windows.Forms.DataGridView)
+        Dim value = OnUi(form, Function() CStr(SettingRow(grid).Cells("Value").Value))
+        Return If(String.IsNullOrEmpty(value), Nothing, value)
+    End Function
+End Module
+
+''' <summary>The label editor: the custom text given to a label in the user's language is saved with the label.</summary>
+Public Module LabelsTry
+    Public Sub Run(explorer As Windows.Forms.Form)
+        ClickPanelButton(explorer, "LabeEditButtonItem")
+        Dim form = ExplorerTry.WaitForForm("LabelEditForm")
+        Settle(form)
+        Console.WriteLine("labels: " & Rows(form, "Alias", "OriginalText", "CustomText").Replace("  ", " ").Replace(" |", " |").TrimEnd())
+        SetCell(form, 0, "CustomText", "Møntsorter")
+        ClickButton(form, "@General_Save")
+        Settle(form)
+        Console.WriteLine("labels after save: " & Rows(form, "Alias", "OriginalText", "CustomText").Replace("  ", " ").TrimEnd())
+    End Sub
+End Module
+
+''' <summary>The menu builder, the context-menu editors of documents and files and the report manager.</summary>
+Public Module MenusAndReportsTry
+    Public Sub Run(explorer As Windows.Forms.Form)
+        ClickPanelButton(explorer, "MenuBuilderButtonItem")
+        Dim form = ExplorerTry.WaitForForm("MenuBuilder")
+        Settle(form)
+        Console.WriteLine("menus: " & Rows(form, "Title", "Type"))
+        OnUi(form, Sub() form.Close())
+
+        ClickPanelButton(explorer, "DocumentContextMenuEditorButtonItem")
+        form = ExplorerTry.WaitForForm("ContextMenuEditor")
+        Settle(form)
+        ClickButton(form, "@General_New")
+        Settle(form)
+        SetCell(form, 1, "Title", "Send to archive")
+        ClickButton(form, "@General_Save")
+        Settle(form)
+        Console.WriteLine("document context menus after save: " & Rows(form, "Title"))
+        OnUi(form, Sub() form.Close())
+
+        ClickPanelButton(explorer, "FileContextMenuEditorButtonItem")
+        form = ExplorerTry.WaitForForm("ContextMenuEditor")
+        Settle(form)
+        Console.WriteLine("file context menus: " & Rows(form, "Title"))
+        OnUi(form, Sub() form.Close())
+
+        ClickPanelButton(explorer, "ReportCenterButtonItem")
+        form = ExplorerTry.WaitForForm("ReportManager")
+        Settle(form)
+        SetCell(form, 0, "ReportName", "Documents per file (monthly)")
+        ClickButton(form, "@General_Save")
+        Settle(form)
+        Console.WriteLine("reports after save: " & Rows(form, "ReportName", "Active"))
+    End Sub
+End Module
+
+''' <summary>Database connections (a new one without a name is refused), API applications, webhooks, archive mappings and search templates.</summary>
+Public Module IntegrationsTry
+    Public Sub Run(explorer As Windows.Forms.Form)
+        ClickPanelButton(explorer, "DatabaseConnectionManagerButtonItem")
+        Dim form = ExplorerTry.WaitForForm("DatabaseConnectionManagerForm")
+        Settle(form)
+        ClickButton(form, "@General_New")
+        Settle(form)
+        SetCell(form, 2, "Server", "127.0.0.1")
+        ClickButton(form, "@General_Save")
+        PrintMessage()
+        SetCell(form, 2, "Name", "Archive db")
+        ClickButton(form, "@General_Save")
+        Settle(form)
+        Console.WriteLine("database connections after save: " & Rows(form, "Name", "Server"))
+        OnUi(form, Sub() form.Close())
+
+        ClickPanelButton(explorer, "APIManagerButtonItem")
+        form = ExplorerTry.WaitForForm("APIManagerForm")
+        Settle(form)
+        ClickButton(form, "@General_New")
+        Settle(form)
+        SetCell(form, 1, "Name", "Portal")
+        SetCell(form, 1, "IsActive", True)
+        ClickButton(form, "@General_Save")
+        Settle(form)
+        Console.WriteLine("API applications after save: " & Rows(form, "Name", "IsActive"))
+        OnUi(form, Sub() form.Close())
+
+        ClickPanelButton(explorer, "WebhooksManagerButtonItem")
+        form = ExplorerTry.WaitForForm("WebhooksManagerForm")
+        Settle(form)
+        SetCell(form, 0, "Url", "http://127.0.0.1/hooks/new-document")
+        ClickButton(form, "@General_Save")
+        Settle(form)
+        Console.WriteLine("webhooks after save: " & Rows(form, "Name", "Url"))
+        OnUi(form, Sub() form.Close())
+
+        ClickPanelButton(explorer, "ArchivingButtonItem")
+        form = ExplorerTry.WaitForForm("ArchivingManagerForm")
+        Settle(form)
+        ClickButton(form, "@General_New")
+        Settle(form)
+        SetCell(form, 1, "Name", "Old cases")
+        ClickButton(form, "@General_Save")
+        Settle(form)
+        Console.WriteLine("archive mappings after save: " & Rows(form, "Name"))
+        OnUi(form, Sub() form.Close())
+
+        ClickPanelButton(explorer, "SearchTemplateDesignerButtonItem")
+        form = ExplorerTry.WaitForForm("SearchTemplateForm")
+        Settle(form)
+        SetCell(form, 0, "Name", "Contracts of this year")
+        ClickButton(form, "@General_Save")
+        Settle(form)
+        Console.WriteLine("search templates after save: " & Rows(form, "Name"))
+    End Sub
+End Module
+
+''' <summary>The action, search and permission logs, the blocked users (one unblocked), the mobile devices (one signed out) and the licence's modules.</summary>
+Public Module LogsAndUsersTry
+    Public Sub Run(explorer As Windows.Forms.Form)
+        ClickPanelButton(explorer, "LogButtonItem")
+        Dim form = ExplorerTry.WaitForForm("Log")
+        Settle(form)
+        Console.WriteLine("log: " & Rows(form, "PerformedBy_DisplayName", "ItemName"))
+        OnUi(form, Sub() form.Close())
+
+        ClickPanelButton(explorer, "SearchLogButtonItem")
+        form = ExplorerTry.WaitForForm("SearchLog")
+        Settle(form)
+        Console.WriteLine("search log: " & Rows(form, "SearcherName", "Query", "NumberOfResults"))
+        OnUi(form, Sub() form.Close())
+
+        ClickPanelButton(explorer, "PermissionLogButtonItem")
+        form = ExplorerTry.WaitForForm("PermissionLog")
+        Settle(form)
+        Console.WriteLine("permission log: " & Rows(form, "PerformedBy_DisplayName", "Name", "Role"))
+        OnUi(form, Sub() form.Close())
+
+        ClickPanelButton(explorer, "BlockedUsersButtonItem")
+        form = ExplorerTry.WaitForForm("BlockedUsersForm")
+        Settle(form)
+        Console.WriteLine("blocked users: " & Rows(form, "Account"))
+        SetCell(form, 0, "Blocked", False)
+        ClickButton(form, "@General_Save")
+        Settle(form)
+        Console.WriteLine("blocked users after save: " & Rows(form, "Account"))
+        OnUi(form, Sub() form.Close())
+
+        ClickPanelButton(explorer, "ActiveMobileUsersButtonItem")
+        form = ExplorerTry.WaitForForm("ActiveMobileUsers")
+        Settle(form)
+        Console.WriteLine("mobile devices: " & Rows(form, "UserName", "DeviceId"))
+        OnUi(form, Sub() Grid(form).CurrentCell = Grid(form).Rows(0).Cells("UserName"))
+        ClickButton(form, "@General_Delete")
+        Settle(form)
+        Console.WriteLine("mobile devices after delete: " & Rows(form, "UserName", "DeviceId"))
+        OnUi(form, Sub() form.Close())
+
+        ClickPanelButton(explorer, "ManageModulesButtonItem")
+        ' No licence key was entered: the main window says so (its own message) before it shows the modules.
+        PrintMessage()
+        form = ExplorerTry.WaitForForm("LicenseModules")
+        Settle(form)
+        Console.WriteLine("licence modules: " & Rows(form, "Module", "Count"))
+    End Sub
+End Module
+
+''' <summary>
+''' The current user's forms of the backstage: an e-mail address added as primary, a picture saved
+''' (the picture box given one, as the file dialog would) and a new home directory; the basic
+''' settings control shows the address and the picture's thumbnail afterwards.
+''' </summary>
+Public Module CurrentUserTry
+
+    Private ReadOnly Flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
+
+    Private Function Member(Of T)(owner As Object, name As String) As T
+        Return CType(owner.GetType().GetProperty(name, Flags).GetValue(owner), T)
+    End Function
+
+    Private Sub ClickItem(explorer As Windows.Forms.Form, name As String)
+        Dim item = Member(Of DevComponents.DotNetBar.BaseItem)(explorer, name)
+        explorer.BeginInvoke(New Windows.Forms.MethodInvoker(Sub() item.RaiseClick()))
+    End Sub
+
+    Public Sub Run(explorer As Windows.Forms.Form)
+        Dim basic = OnUi(explorer, Function() CType(Member(Of DevComponents.DotNetBar.ControlContainerItem)(explorer, "BasicSettingsControlContainer").Control, Windows.Forms.Control))
+
+        ClickItem(explorer, "EditEmailsLabelItem")
+        Dim emails = ExplorerTry.WaitForForm("EditCurrentUserEmailsForm")
+        OnUi(emails, Sub()
+                         Dim row = AllControls(emails).OfType(Of Windows.Forms.Panel)().Last(Function(p) p.Controls.OfType(Of Windows.Forms.TextBox)().Any())
+                         row.Controls.OfType(Of Windows.Forms.TextBox)().First().Text = "demo@example.org"
+                         row.Controls.OfType(Of Windows.Forms.RadioButton)().First().Checked = True
+                     End Sub)
+        emails.BeginInvoke(New Windows.Forms.MethodInvoker(Sub() Member(Of DevComponents.DotNetBar.ButtonItem)(emails, "SaveButtonItem").RaiseClick()))
+        Settle(explorer)
+        Console.WriteLine("basic settings after e-mail: " & OnUi(explorer, Function() Member(Of Windows.Forms.Control)(basic, "UserNameLabel").Text & " " & Member(Of Windows.Forms.Control)(basic, "UserEmailLabel").Text))
+
+        ClickItem(explorer, "ChangeCurrrentUserImageLabelItem")
+        Dim pictureForm = ExplorerTry.WaitForForm("EditCurrentUserPictureForm")
+        Dim editor = Member(Of Windows.Forms.Control)(pictureForm, "LinkedPictureEditor")
+        OnUi(pictureForm, Sub()
+                              Dim shown As New Drawing.Bitmap(120, 90)
+                              Using g = Drawing.Graphics.FromImage(shown)
+                                  g.Clear(Drawing.Color.SteelBlue)
+                              End Using
+                              CType(editor.GetType().GetField("_PictureBox", Flags).GetValue(editor), Windows.Forms.PictureBox).Image = shown
+                          End Sub)
+        ClickButton(pictureForm, "@General_Save")
+        Settle(explorer)
+        Dim thumb = OnUi(explorer, Function() Member(Of Drawing.Bitmap)(basic, "ThumbImage_72x72"))
+        Console.WriteLine("basic settings picture after save: " & If(thumb Is Nothing, "none", $"{thumb.Width}x{thumb.Height} of the saved picture"))
+
+        ClickItem(explorer, "EditHDLabelItem")
+        Dim home = ExplorerTry.WaitForForm("EditCurrentUserHDForm")
+        OnUi(home, Sub() Member(Of Windows.Forms.Control)(home, "NewHDTextBox").Text = "/tmp/demo-home")
+        home.BeginInvoke(New Windows.Forms.MethodInvoker(Sub() Member(Of DevComponents.DotNetBar.ButtonItem)(home, "SaveButtonItem").RaiseClick()))
+        Settle(explorer)
+        Console.WriteLine("home directory form closed: " & Not OnUi(explorer, Function() home.Visible))
+    End Sub
+End Module
