@@ -10,10 +10,10 @@ Public Class AddressBookTests
         Dim data = ServerStandIn.CopyData()
         Dim output = Run("AddressBookList", data)
         Assert.Contains("contact types: Customers, Suppliers", output)
-        Assert.Contains("contacts of Customers: Havn Shipping A/S, Anne Berg, Bo Holm", output)
-        Assert.Contains("company view: Havn Shipping A/S" & vbLf, output)
-        Assert.Contains("person view: Anne Berg, Bo Holm" & vbLf, output)
-        Assert.Contains("users and groups: Demo User, Second User, Reception, Domain Users", output)
+        Assert.Contains("contacts of Customers: Nordic Property A/S, Havn Shipping A/S, Karen Dahl, Anne Berg, Bo Holm", output)
+        Assert.Contains("company view: Nordic Property A/S, Havn Shipping A/S" & vbLf, output)
+        Assert.Contains("person view: Karen Dahl, Anne Berg, Bo Holm" & vbLf, output)
+        Assert.Contains("users and groups: Demo User, Second User, Former Employee, Reception, Domain Users", output)
         Assert.Contains("members of Reception: Demo User" & vbLf, output)
         Assert.Contains("column views: @General_default, Contact details", output)
         Assert.Contains("column view: @General_PersonalColumnView (Contact details)", output)
@@ -26,13 +26,58 @@ Public Class AddressBookTests
         Dim data = ServerStandIn.CopyData()
         Dim output = Run("AddressBookCreate", data)
         Assert.Contains("company without a name: @Validation_RequiredFieldsAreNotFilledOut", output)
-        Assert.Contains("after edit: Havn Shipping & Logistics A/S, Nordlys Energi A/S, Anne Berg, Bo Holm, Carl Dahl", output)
+        Assert.Contains("after edit: Nordic Property A/S, Havn Shipping & Logistics A/S, Nordlys Energi A/S, Karen Dahl, Anne Berg, Bo Holm, Carl Dahl", output)
         Dim company = Records(data, "Company").Single(Function(c) CStr(c.Attribute("displayName")) = "Nordlys Energi A/S")
         Assert.Equal({"12341234", "1", "N"}, {"cVR", "contactTypeId", "firstLetter"}.Select(Function(a) CStr(company.Attribute(a))))
         Dim person = Records(data, "Person").Single(Function(c) CStr(c.Attribute("displayName")) = "Carl Dahl")
         Assert.Equal({"Carl", "Dahl", "1"}, {"firstName", "lastName", "contactTypeId"}.Select(Function(a) CStr(person.Attribute(a))))
         Assert.Equal("Havn Shipping & Logistics A/S", CStr(Records(data, "Company").Single(Function(c) CStr(c.Attribute("contactId")) = "1").Attribute("displayName")))
-        Assert.Equal(6, Records(data, "Company").Count + Records(data, "Person").Count)
+        Assert.Equal(8, Records(data, "Company").Count + Records(data, "Person").Count)
+    End Sub
+
+    ''' <summary>
+    ''' Bo Holm attached to Havn Shipping A/S and made its primary person, Anne Berg detached from it
+    ''' and deleted, Bo Holm disabled, the company's vCard written.
+    ''' </summary>
+    <Fact>
+    Public Sub AddressBook_AttachesDetachesDisablesAndDeletesContactsAndWritesAVCard()
+        Dim data = ServerStandIn.CopyData()
+        Dim output = Run("AddressBookContacts", data)
+        Assert.Contains("persons offered: Karen Dahl, Bo Holm", output)
+        Assert.Contains("after delete: Nordic Property A/S, Havn Shipping A/S, Karen Dahl, Bo Holm" & vbLf, output)
+        Assert.Matches("vCard: BEGIN:VCARD .*FN:Havn Shipping A/S", output)
+        Dim persons = Records(data, "Person")
+        Assert.DoesNotContain(persons, Function(c) CStr(c.Attribute("displayName")) = "Anne Berg")
+        Dim bo = persons.Single(Function(c) CStr(c.Attribute("displayName")) = "Bo Holm")
+        Assert.Equal({"1", "1", "1"}, {"parentId", "isPrimary", "disabled"}.Select(Function(a) CStr(bo.Attribute(a))))
+    End Sub
+
+    ''' <summary>A local group created (first under a name in use: the client's message), a user added to it and removed.</summary>
+    <Fact>
+    Public Sub AddressBook_CreatesALocalGroupAndAddsAndRemovesAMember()
+        Dim data = ServerStandIn.CopyData()
+        Dim output = Run("AddressBookGroups", data)
+        Assert.Contains("group name in use: GartaNia: @General_AnItemWithThatNameAlreadyExist", output)
+        Assert.Contains("groups of LocalGroup: Reception, Archive", output)
+        Assert.Contains("members of Archive: Second User" & vbLf, output)
+        Assert.Contains("after remove: " & vbLf, output)
+        Dim group = Records(data, "Group").Single(Function(g) CStr(g.Attribute("name")) = "Archive")
+        Assert.Equal("1", CStr(group.Attribute("isLocal")))
+        Assert.DoesNotContain(Records(data, "GroupMember"), Function(m) CStr(m.Attribute("groupId")) = CStr(group.Attribute("groupId")))
+    End Sub
+
+    ''' <summary>A letter mailing list created (first under a name in use) and deleted; an entry of a list deleted.</summary>
+    <Fact>
+    Public Sub AddressBook_CreatesAndDeletesLetterMailingListsAndTheirEntries()
+        Dim data = ServerStandIn.CopyData()
+        Dim output = Run("AddressBookMailingLists", data)
+        Assert.Contains("list name in use: GartaNia: @General_AnItemWithThatNameAlreadyExist", output)
+        Assert.Contains("letter mailing lists: Christmas cards, Newsletter", output)
+        Assert.Contains("entries of Christmas cards: Havn Shipping A/S" & vbLf, output)
+        Assert.Contains("after entry delete: " & vbLf, output)
+        Assert.Contains("after list delete: Christmas cards" & vbLf, output)
+        Assert.Equal({"Christmas cards"}, Records(data, "LetterMailingList").Select(Function(l) CStr(l.Attribute("name"))))
+        Assert.Empty(Records(data, "LetterMailingListEntry"))
     End Sub
 
     ''' <summary>
@@ -48,7 +93,7 @@ Public Class AddressBookTests
             Dim output = Run("AddressBookCvr", data)
             Assert.Contains("unknown number: @AddressBook_NoContactWasFound: @Adressbook_SearchFoundNoMatchingresults", output)
             Assert.Contains("register: Nordby Byg ApS, Havnegade 12B, 2 8000 Aarhus C Danmark | Nordby Byg Værksted, Industrivej 7 8200 Aarhus N Danmark", output)
-            Assert.Contains("after import: Havn Shipping A/S, Nordby Byg ApS, Anne Berg, Bo Holm", output)
+            Assert.Contains("after import: Nordic Property A/S, Havn Shipping A/S, Nordby Byg ApS, Karen Dahl, Anne Berg, Bo Holm", output)
             Dim company = Records(data, "Company").Single(Function(c) CStr(c.Attribute("cVR")) = "11223344")
             Assert.Equal({"Nordby Byg ApS", "1"}, {"displayName", "contactTypeId"}.Select(Function(a) CStr(company.Attribute(a))))
             Dim address = company.Element("addresses").Elements().Single()
@@ -192,6 +237,63 @@ Public Module AddressBookCvrTry
     End Sub
 End Module
 
+''' <summary>Attaches, detaches, makes primary, disables and deletes contacts of Customers from the ribbon; opens a vCard.</summary>
+Public Module AddressBookContactsTry
+    Public Sub Run(explorer As Form)
+        AddressBookTry.Open(explorer)
+        AddressBookTry.SelectContactType(explorer, "Customers")
+        AddressBookTry.SelectRow(explorer, "Havn Shipping A/S")
+        AddressBookTry.Pick(explorer, AddressBookTry.OpenWindow(explorer, "AttachPersonButtonItem", "ContactPickerDialog"), "Bo Holm", "persons offered")
+        For Each item In {"Bo Holm", "ABPrimaryPersonButtonItem", "Anne Berg", "ABCreateDetachButtonItem", "Bo Holm", "ABEnableDisableContactButtonItem", "Anne Berg", "ABDeleteButtonItem"}
+            If item.StartsWith("AB") Then AddressBookTry.Click(explorer, item) Else AddressBookTry.SelectRow(explorer, item)
+        Next
+        AddressBookTry.PrintRows(explorer, "after delete")
+        AddressBookTry.SelectRow(explorer, "Havn Shipping A/S")
+        ' The card is written to the temp folder, then opened; no program opens .vcf files here (the client's message).
+        explorer.BeginInvoke(New MethodInvoker(Sub() CType(AddressBookTry.Member(explorer, "OpenVCardButtonItem"), DevComponents.DotNetBar.ButtonItem).RaiseClick()))
+        AddressBookTry.CloseMessage(explorer)
+        Console.WriteLine("vCard: " & String.Join(" ", File.ReadAllLines(Path.Combine(Path.GetTempPath(), "Havn Shipping A_S.vcf"))))
+    End Sub
+End Module
+
+''' <summary>Creates a local group (first under a name in use), adds a user to it and removes him.</summary>
+Public Module AddressBookGroupsTry
+    Public Sub Run(explorer As Form)
+        AddressBookTry.Open(explorer)
+        AddressBookTry.SelectRoot(explorer, "LocalGroup")
+        AddressBookTry.AskName(explorer, "ABCreateGroupButtonItem", "Reception")
+        Console.WriteLine("group name in use: " & AddressBookTry.CloseMessage(explorer))
+        AddressBookTry.AskName(explorer, "ABCreateGroupButtonItem", "Archive")
+        AddressBookTry.SelectGroup(explorer, "LocalGroup", "Archive")
+        AddressBookTry.OnUi(explorer, Sub() AddressBookTry.Tree(explorer).Focus())
+        AddressBookTry.Pick(explorer, AddressBookTry.OpenWindow(explorer, "ABAddUserToGroupButtonItem", "ContactPickerDialog"), "Second User", "users offered")
+        AddressBookTry.PrintRows(explorer, "members of Archive")
+        AddressBookTry.SelectRow(explorer, "Second User")
+        AddressBookTry.CallExplorer(explorer, "RemoveUserFromGroup")
+        AddressBookTry.PrintRows(explorer, "after remove")
+    End Sub
+End Module
+
+''' <summary>Creates a letter mailing list (first under a name in use), deletes an entry of a list and the new list.</summary>
+Public Module AddressBookMailingListsTry
+    Public Sub Run(explorer As Form)
+        AddressBookTry.Open(explorer)
+        AddressBookTry.SelectRoot(explorer, "LetterMailingLists")
+        AddressBookTry.AskName(explorer, "AB_NewLetterMailingListButtonItem", "Christmas cards")
+        Console.WriteLine("list name in use: " & AddressBookTry.CloseMessage(explorer))
+        AddressBookTry.AskName(explorer, "AB_NewLetterMailingListButtonItem", "Newsletter")
+        AddressBookTry.SelectChild(explorer, "LetterMailingLists", "Christmas cards", "letter mailing lists")
+        AddressBookTry.PrintRows(explorer, "entries of Christmas cards")
+        AddressBookTry.SelectRow(explorer, "Havn Shipping A/S")
+        AddressBookTry.CallExplorer(explorer, "DeleteLetterMailingListEntry")
+        AddressBookTry.PrintRows(explorer, "after entry delete")
+        AddressBookTry.SelectChild(explorer, "LetterMailingLists", "Newsletter", "letter mailing lists")
+        AddressBookTry.OnUi(explorer, Sub() AddressBookTry.Tree(explorer).Focus())
+        AddressBookTry.Click(explorer, "ABDeleteButtonItem")
+        Console.WriteLine("after list delete: " & AddressBookTry.OnUi(explorer, Function() String.Join(", ", AddressBookTry.Tree(explorer).GetLetterMailingListRootNode().Nodes.Cast(Of DevComponents.AdvTree.Node)().Select(Function(n) n.Text))))
+    End Sub
+End Module
+
 ''' <summary>What the address book jobs share: the tab opened, its tree, its grid.</summary>
 Public NotInheritable Class AddressBookTry
     Private Shared ReadOnly Flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
@@ -272,8 +374,46 @@ Public NotInheritable Class AddressBookTry
         Return OnUi(explorer, Function() Grid(explorer).ContactItemListBindingSource.Cast(Of Object)().ToList())
     End Function
 
+    ''' <summary>A row as the grid names it (an entry of a letter mailing list by its contact).</summary>
+    Public Shared Function RowName(row As Object) As String
+        Dim entry = TryCast(row, GartaNia.Client.UserInterface.Contact.LetterMailinigListEntryItem)
+        Return If(entry Is Nothing, row.ToString(), entry.LetterMailinigListEntry.Contact.DisplayName)
+    End Function
+
     Public Shared Sub PrintRows(explorer As Form, title As String)
-        Console.WriteLine("{0}: {1}", title, String.Join(", ", Rows(explorer).Select(Function(r) r.ToString())))
+        Console.WriteLine("{0}: {1}", title, String.Join(", ", Rows(explorer).Select(AddressOf RowName)))
+    End Sub
+
+    ''' <summary>Clicks the main window's ribbon button.</summary>
+    Public Shared Sub Click(explorer As Form, button As String)
+        OnUi(explorer, Sub() CType(Member(explorer, button), DevComponents.DotNetBar.ButtonItem).RaiseClick())
+        Threading.Thread.Sleep(500)
+    End Sub
+
+    ''' <summary>Runs one of the main window's own address book commands (one no ribbon button of this tree starts).</summary>
+    Public Shared Sub CallExplorer(explorer As Form, command As String)
+        OnUi(explorer, Sub() explorer.GetType().GetMethod(command, Flags, Nothing, Type.EmptyTypes, Nothing).Invoke(explorer, Nothing))
+        Threading.Thread.Sleep(500)
+    End Sub
+
+    ''' <summary>Prints what the picker offers, picks the named one and clicks OK.</summary>
+    Public Shared Sub Pick(explorer As Form, picker As Form, name As String, title As String)
+        OnUi(explorer, Sub()
+                           Dim list = CType(Member(picker, "_List"), ListBox)
+                           Dim names = list.Items.Cast(Of Object)().Select(Function(i) CStr(CallByName(i, "DisplayName", CallType.Get))).ToList()
+                           Console.WriteLine("{0}: {1}", title, String.Join(", ", names))
+                           list.SelectedIndex = names.IndexOf(name)
+                           CType(Member(picker, "_OkButton"), Button).PerformClick()
+                       End Sub)
+        WaitClosed(picker)
+    End Sub
+
+    ''' <summary>Clicks the ribbon button that asks for a name, types it and clicks OK.</summary>
+    Public Shared Sub AskName(explorer As Form, button As String, name As String)
+        Dim dialog = OpenWindow(explorer, button, "NameDialog")
+        Fill(explorer, dialog, "_NameBox", name)
+        OnUi(explorer, Sub() CType(Member(dialog, "_OkButton"), Button).PerformClick())
+        WaitClosed(dialog)
     End Sub
 
     ''' <summary>Selects the grid's row of that name (the only selected row).</summary>
@@ -281,7 +421,7 @@ Public NotInheritable Class AddressBookTry
         OnUi(explorer, Sub()
                            ' As a click on the row: the grid takes the focus, then the row is selected.
                            Dim view = Grid(explorer).ItemsGridView
-                           Dim index = Rows(explorer).FindIndex(Function(r) r.ToString() = name)
+                           Dim index = Rows(explorer).FindIndex(Function(r) RowName(r) = name)
                            view.Focus()
                            view.ClearSelection()
                            view.CurrentCell = view.Rows(index).Cells(0)

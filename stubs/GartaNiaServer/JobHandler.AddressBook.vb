@@ -85,6 +85,12 @@ Partial Public Class JobHandler
                 _Data.Save()
                 Return String.Empty
 
+            Case "Address_Model_LoadByParent", "Phone_Model_LoadByParent", "EmailAddress_Model_LoadByParent"
+                ' A contact's addresses, phones and e-mail addresses, kept in its record as Contact.ToXml writes them.
+                Dim tableId As String = P_(p, "tableId")
+                Dim contact As XElement = If(tableId = TABLEID_PERSON OrElse tableId = TABLEID_COMPANY, Contacts(tableId).FirstOrDefault(Function(c) CStr(c.Attribute("contactId")) = P_(p, "recordId")), Nothing)
+                Return ListAnswer(If(contact Is Nothing, Enumerable.Empty(Of XElement)(), contact.Elements().Elements(name.Substring(0, name.IndexOf("_"c)))))
+
             ' ---- a person and its company ----
             Case "AttachPersonToCompany"
                 Dim person As XElement = FindContact(P_(p, "personId"))
@@ -144,6 +150,42 @@ Partial Public Class JobHandler
                 _Data.Records("Group").Where(Function(g) CStr(g.Attribute("groupId")) = id).
                     Concat(_Data.Records("GroupMember").Where(Function(m) CStr(m.Attribute("groupId")) = id)).
                     Concat(_Data.Records("GroupRelation").Where(Function(r) CStr(r.Attribute("parentId")) = id OrElse CStr(r.Attribute("childId")) = id)).ToList().ForEach(Sub(r) r.Remove())
+                _Data.Save()
+                Return String.Empty
+
+            ' ---- letter mailing lists and their entries ----
+            Case "LetterMailingList_LoadByUserId"
+                Return ListAnswer(UserLetterMailingLists(p))
+            Case "LetterMailingList_LoadById"
+                Return ObjectAnswer(_Data.FindRecord("LetterMailingList", "letterMailingListId", P_(p, "id")))
+            Case "LetterMailingList_CheckName"
+                ' True when no other list has the name.
+                Return (Not _Data.Records("LetterMailingList").Any(Function(l) CStr(l.Attribute("letterMailingListId")) <> P_(p, "id") AndAlso String.Equals(CStr(l.Attribute("name")), P_(p, "name"), StringComparison.OrdinalIgnoreCase))).ToString()
+            Case "LetterMailingList_InUse"
+                ' In use (UseStatus 1) while it holds entries.
+                Return If(LetterMailingListEntries(P_(p, "id")).Any(), "1", "0")
+            Case "LetterMailingList_Save"
+                Dim list As XElement = FirstObject(P_(p, "letterMailingList"))
+                Dim existing As XElement = _Data.FindRecord("LetterMailingList", "letterMailingListId", CStr(list.Attribute("letterMailingListId")))
+                If existing Is Nothing Then
+                    list.SetAttributeValue("letterMailingListId", _Data.Records("LetterMailingList").Select(Function(l) CInt(l.Attribute("letterMailingListId"))).DefaultIfEmpty(0).Max() + 1)
+                    _Data.AddRecord(list)
+                Else
+                    existing.ReplaceWith(list)
+                    _Data.Save()
+                End If
+                Return CStr(list.Attribute("letterMailingListId"))
+            Case "LetterMailingList_Delete"
+                Dim id As String = P_(p, "letterMailingListId")
+                _Data.Records("LetterMailingList").Where(Function(l) CStr(l.Attribute("letterMailingListId")) = id).Concat(LetterMailingListEntries(id)).ToList().ForEach(Sub(r) r.Remove())
+                _Data.Save()
+                Return String.Empty
+            Case "LoadLetterMailingListEntryByLetterMailingListId"
+                Return ListAnswer(LetterMailingListEntries(P_(p, "letterMailingListId")))
+            Case "LoadLetterMailingListEntryById"
+                Return ObjectAnswer(_Data.FindRecord("LetterMailingListEntry", "letterMailingListEntryId", P_(p, "id")))
+            Case "DeleteLetterMailingListEntry"
+                _Data.Records("LetterMailingListEntry").Where(Function(e) CStr(e.Attribute("letterMailingListEntryId")) = P_(p, "letterMailingListEntryId")).ToList().ForEach(Sub(e) e.Remove())
                 _Data.Save()
                 Return String.Empty
         End Select
@@ -289,6 +331,10 @@ Partial Public Class JobHandler
     ''' <summary>The letter mailing lists the calling user made or that are shared.</summary>
     Private Function UserLetterMailingLists(ByVal p As Dictionary(Of String, String)) As IEnumerable(Of XElement)
         Return _Data.Records("LetterMailingList")
+    End Function
+
+    Private Function LetterMailingListEntries(ByVal letterMailingListId As String) As IEnumerable(Of XElement)
+        Return _Data.Records("LetterMailingListEntry").Where(Function(e) CStr(e.Attribute("letterMailingListId")) = letterMailingListId)
     End Function
 
 #End Region

@@ -1,4 +1,4 @@
-﻿' Stands in for the job dispatcher of the GartaNia application server: reads the parameters of
+' Stands in for the job dispatcher of the GartaNia application server: reads the parameters of
 ' the request XML the client's WebService provider writes (&lt;params&gt;&lt;param name=".." value=".."/&gt;...),
 ' runs the job from the data file and returns the answer text in the form the provider parses:
 ' "" for Nothing, plain text for numbers and flags, &lt;object&gt;&lt;Element .../&gt;&lt;/object&gt; for one
@@ -209,8 +209,11 @@ Partial Public Class JobHandler
             ' ---- the address book: contact types, contacts, groups, letter mailing lists (JobHandler.AddressBook.vb) ----
             Case "ExplorerView_LoadByType", "ExplorerView_LoadById", "UserDefinedMenu_LoadByTypeIdAndType", "ExplorerViewUserRelation_GetRelationForUserAndNode", "ExplorerViewUserRelation_Save", "LoadAllContactType", "LoadAllInUseContactType", "Contact_LoadByContactTypeId", "Contact_LoadById", "Contact_LoadPersonsByCompanyId",
                  "Contact_LoadPrimaryPersonByCompanyId", "Contact_InUse", "Contact_Save", "Contact_Delete", "Contact_MultipleDelete", "DisableContact", "EnableContact",
+                 "Address_Model_LoadByParent", "Phone_Model_LoadByParent", "EmailAddress_Model_LoadByParent",
                  "AttachPersonToCompany", "DeleteCompanyPersonRelation", "EnablePrimaryContact", "DisablePrimaryContact",
-                 "Group_Model_LoadById", "User_LoadUsersByGroupId", "User_LoadByGroupId", "Group_CheckName", "Group_Save", "Group_AddUser", "Group_RemoveUser", "Group_Delete"
+                 "Group_Model_LoadById", "User_LoadUsersByGroupId", "User_LoadByGroupId", "Group_CheckName", "Group_Save", "Group_AddUser", "Group_RemoveUser", "Group_Delete",
+                 "LetterMailingList_LoadByUserId", "LetterMailingList_LoadById", "LetterMailingList_CheckName", "LetterMailingList_InUse", "LetterMailingList_Save", "LetterMailingList_Delete",
+                 "LoadLetterMailingListEntryByLetterMailingListId", "LoadLetterMailingListEntryById", "DeleteLetterMailingListEntry"
                 Return RunAddressBookJob(name, p, caller)
             ' ---- the other tabs: tasks, alerts and subscriptions, agenda, journal, digital post, mail lists, publishing (JobHandler.Tabs.vb) ----
             Case "LoadAllNotificationsByType", "LoadAllNotificationsByTypeAndUser", "LoadAllNotificationsByList", "LoadNotificationById", "SaveNotification",

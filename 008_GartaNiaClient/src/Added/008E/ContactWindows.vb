@@ -300,17 +300,16 @@ Namespace ActionModel
 End Namespace
 
 Namespace UserInterface.Contact
-    ''' <summary>Picks one contact of a list (e.g. the person to attach to a company).</summary>
-    Public Class ContactPickerDialog
+    ''' <summary>A dialog of the address book with OK and Cancel at its foot; the fields a subclass adds fill the rest.</summary>
+    Public Class OkCancelDialog
         Inherits System.Windows.Forms.Form
 
-        Private ReadOnly _List As New ListBox() With {.Dock = DockStyle.Fill, .DisplayMember = "DisplayName"}
-        Private ReadOnly _OkButton As New Button() With {.AutoSize = True, .DialogResult = DialogResult.OK}
-        Private ReadOnly _CancelButton As New Button() With {.AutoSize = True, .DialogResult = DialogResult.Cancel}
+        Protected ReadOnly _OkButton As New Button() With {.AutoSize = True, .DialogResult = DialogResult.OK}
+        Protected ReadOnly _CancelButton As New Button() With {.AutoSize = True, .DialogResult = DialogResult.Cancel}
 
-        Public Sub New(title As String, contacts As IEnumerable(Of Fundamentals.Model.AddressBook.Contact))
+        Protected Sub New(title As String, size As Size)
             Text = title
-            Size = New Size(360, 320)
+            Me.Size = size
             StartPosition = FormStartPosition.CenterParent
             ShowInTaskbar = False
             _OkButton.Text = Client.Label.GetLabel("@general_ok")
@@ -318,10 +317,29 @@ Namespace UserInterface.Contact
             Dim buttons As New FlowLayoutPanel() With {.Dock = DockStyle.Bottom, .Height = 34, .FlowDirection = FlowDirection.RightToLeft}
             buttons.Controls.Add(_CancelButton)
             buttons.Controls.Add(_OkButton)
-            Controls.Add(_List)
             Controls.Add(buttons)
             AcceptButton = _OkButton
             CancelButton = _CancelButton
+        End Sub
+
+        ''' <summary>Adds the fields above the buttons, the first given at the top.</summary>
+        Protected Sub AddFields(ParamArray fields As Control())
+            For Each field As Control In fields
+                Controls.Add(field)
+                field.BringToFront()
+            Next
+        End Sub
+    End Class
+
+    ''' <summary>Picks one contact (or user) of a list (e.g. the person to attach to a company, the user to add to a group).</summary>
+    Public Class ContactPickerDialog
+        Inherits OkCancelDialog
+
+        Private ReadOnly _List As New ListBox() With {.Dock = DockStyle.Fill, .DisplayMember = "DisplayName"}
+
+        Public Sub New(title As String, contacts As IEnumerable)
+            MyBase.New(title, New Size(360, 320))
+            AddFields(_List)
             _List.Items.AddRange(contacts.Cast(Of Object)().ToArray())
             If _List.Items.Count > 0 Then _List.SelectedIndex = 0
             _OkButton.Enabled = _List.Items.Count > 0
@@ -330,6 +348,12 @@ Namespace UserInterface.Contact
         Public ReadOnly Property SelectedContact As Fundamentals.Model.AddressBook.Contact
             Get
                 Return TryCast(_List.SelectedItem, Fundamentals.Model.AddressBook.Contact)
+            End Get
+        End Property
+
+        Public ReadOnly Property SelectedItem As Object
+            Get
+                Return _List.SelectedItem
             End Get
         End Property
     End Class
