@@ -86,10 +86,15 @@ Partial Public Class JobHandler
                 Return String.Empty
 
             Case "Address_Model_LoadByParent", "Phone_Model_LoadByParent", "EmailAddress_Model_LoadByParent"
-                ' A contact's addresses, phones and e-mail addresses, kept in its record as Contact.ToXml writes them.
+                ' A contact's addresses, phones and e-mail addresses are kept in its record as Contact.ToXml
+                ' writes them; those of another record (a user's) as records of their own.
+                Dim kind As String = name.Substring(0, name.IndexOf("_"c))
                 Dim tableId As String = P_(p, "tableId")
-                Dim contact As XElement = If(tableId = TABLEID_PERSON OrElse tableId = TABLEID_COMPANY, Contacts(tableId).FirstOrDefault(Function(c) CStr(c.Attribute("contactId")) = P_(p, "recordId")), Nothing)
-                Return ListAnswer(If(contact Is Nothing, Enumerable.Empty(Of XElement)(), contact.Elements().Elements(name.Substring(0, name.IndexOf("_"c)))))
+                If tableId = TABLEID_PERSON OrElse tableId = TABLEID_COMPANY Then
+                    Dim contact As XElement = Contacts(tableId).FirstOrDefault(Function(c) CStr(c.Attribute("contactId")) = P_(p, "recordId"))
+                    Return ListAnswer(If(contact Is Nothing, Enumerable.Empty(Of XElement)(), contact.Elements().Elements(kind)))
+                End If
+                Return ListAnswer(_Data.Records(kind).Where(Function(r) CStr(r.Attribute("tableId")) = tableId AndAlso CStr(r.Attribute("recordId")) = P_(p, "recordId")))
 
             ' ---- a person and its company ----
             Case "AttachPersonToCompany"

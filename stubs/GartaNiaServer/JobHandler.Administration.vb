@@ -77,8 +77,6 @@ Partial Public Class JobHandler
                 Return ListAnswer(_Data.Records("SearchLogItem"))
             Case "PermissionLogLoadPermissionLog"
                 Return ListAnswer(_Data.Records("PermissionLogEntry"))
-            Case "EmailAddress_Model_LoadByParent"
-                Return ListAnswer(_Data.Records("EmailAddress").Where(Function(r) CStr(r.Attribute("tableId")) = P_(p, "tableId") AndAlso CStr(r.Attribute("recordId")) = P_(p, "recordId")))
             Case "EmailAddress_Model_SaveList"
                 ' The record's addresses become those of the list (each new one under the next free id).
                 For Each old As XElement In _Data.Records("EmailAddress").Where(Function(r) CStr(r.Attribute("tableId")) = P_(p, "parentType") AndAlso CStr(r.Attribute("recordId")) = P_(p, "parentId")).ToList()

@@ -230,7 +230,7 @@ Partial Public Class JobHandler
                  "LocalizationLabelSaveAllManualLabel", "LocalizationLabelSaveByAlias", "UserDefinedMenu_LoadByType", "UserDefinedMenu_Save",
                  "LoadAllReports", "SaveReport", "WebHook_Save", "APIApplication_Save", "LoadAllCaseArchiveMappings", "SaveCaseArchiveMapping",
                  "SearchCriteria_Save", "UserMobile_LoadAll", "UserMobile_Expire", "LoadLog", "SaveLog", "Log_Search_LoadLog", "PermissionLogLoadPermissionLog",
-                 "Save_PreferencesPerUser", "EmailAddress_Model_LoadByParent", "EmailAddress_Model_SaveList", "LoadLinkedPictureByRecordId",
+                 "Save_PreferencesPerUser", "EmailAddress_Model_SaveList", "LoadLinkedPictureByRecordId",
                  "SaveLinkedPicture", "SaveThumbLinkedPicture", "DeleteLinkedPictureByRecordId"
                 Return RunAdministrationJob(name, p, caller)
 
