@@ -28,8 +28,6 @@ Partial Public Class JobHandler
             ' ---- the column views a list of contacts may be shown in ----
             Case "ExplorerView_LoadByType"
                 Return ListAnswer(_Data.Records("ExplorerView").Where(Function(v) CStr(v.Attribute("t")) = P_(p, "type")))
-            Case "ExplorerView_LoadById"
-                Return ObjectAnswer(_Data.FindRecord("ExplorerView", "id", P_(p, "explorerViewId")))
             Case "ExplorerViewUserRelation_GetRelationForUserAndNode"
                 Return ObjectAnswer(_Data.Records("ExplorerViewUserRelation").FirstOrDefault(Function(r) CStr(r.Attribute("userId")) = P_(p, "userId") AndAlso
                     CStr(r.Attribute("recordId")) = P_(p, "recordId") AndAlso CStr(r.Attribute("nodeTypeId")) = P_(p, "nodeTypeId")))
@@ -42,11 +40,6 @@ Partial Public Class JobHandler
                 If existing IsNot Nothing Then existing.Remove()
                 _Data.AddRecord(relation)
                 Return id.ToString()
-
-            ' ---- the user-defined menu of a contact list's contacts (none unless the data holds one) ----
-            Case "UserDefinedMenu_LoadByTypeIdAndType"
-                Return ObjectAnswer(_Data.Records("UserDefinedMenu").FirstOrDefault(Function(m) CStr(m.Attribute("typeId")) = P_(p, "typeId") AndAlso
-                    CStr(m.Attribute("nodeType")) = P_(p, "nodeType") AndAlso CStr(m.Attribute("menuStyle")) = P_(p, "menuStyle")))
 
             ' ---- contact types ----
             Case "LoadAllContactType", "LoadAllInUseContactType"

@@ -207,7 +207,7 @@ Partial Public Class JobHandler
             Case "Save", "FileFolder_Save"
                 Return RunDocumentJob(name, p, caller)
             ' ---- the address book: contact types, contacts, groups, letter mailing lists (JobHandler.AddressBook.vb) ----
-            Case "ExplorerView_LoadByType", "ExplorerView_LoadById", "UserDefinedMenu_LoadByTypeIdAndType", "ExplorerViewUserRelation_GetRelationForUserAndNode", "ExplorerViewUserRelation_Save", "LoadAllContactType", "LoadAllInUseContactType", "Contact_LoadByContactTypeId", "Contact_LoadById", "Contact_LoadPersonsByCompanyId",
+            Case "ExplorerView_LoadByType", "ExplorerViewUserRelation_GetRelationForUserAndNode", "ExplorerViewUserRelation_Save", "LoadAllContactType", "LoadAllInUseContactType", "Contact_LoadByContactTypeId", "Contact_LoadById", "Contact_LoadPersonsByCompanyId",
                  "Contact_LoadPrimaryPersonByCompanyId", "Contact_InUse", "Contact_Save", "Contact_Delete", "Contact_MultipleDelete", "DisableContact", "EnableContact",
                  "Address_Model_LoadByParent", "Phone_Model_LoadByParent", "EmailAddress_Model_LoadByParent",
                  "AttachPersonToCompany", "DeleteCompanyPersonRelation", "EnablePrimaryContact", "DisablePrimaryContact",
