@@ -52,7 +52,7 @@ Public Class AddressBookTests
         Assert.Equal({"1", "1", "1"}, {"parentId", "isPrimary", "disabled"}.Select(Function(a) CStr(bo.Attribute(a))))
     End Sub
 
-    ''' <summary>A local group created (first under a name in use: the client's message), a user added to it and removed.</summary>
+    ''' <summary>A local group created (first under a name in use: the client's message), a user added to it and removed; a user's vCard.</summary>
     <Fact>
     Public Sub AddressBook_CreatesALocalGroupAndAddsAndRemovesAMember()
         Dim data = ServerStandIn.CopyData()
@@ -61,6 +61,7 @@ Public Class AddressBookTests
         Assert.Contains("groups of LocalGroup: Reception, Archive", output)
         Assert.Contains("members of Archive: Second User" & vbLf, output)
         Assert.Contains("after remove: " & vbLf, output)
+        Assert.Matches("user vCard: BEGIN:VCARD .*FN:Demo User ORG:Example Ltd;Legal", output)
         Dim group = Records(data, "Group").Single(Function(g) CStr(g.Attribute("name")) = "Archive")
         Assert.Equal("1", CStr(group.Attribute("isLocal")))
         Assert.DoesNotContain(Records(data, "GroupMember"), Function(m) CStr(m.Attribute("groupId")) = CStr(group.Attribute("groupId")))
@@ -256,7 +257,7 @@ Public Module AddressBookContactsTry
     End Sub
 End Module
 
-''' <summary>Creates a local group (first under a name in use), adds a user to it and removes him.</summary>
+''' <summary>Creates a local group (first under a name in use), adds a user to it and removes him, opens a user's vCard.</summary>
 Public Module AddressBookGroupsTry
     Public Sub Run(explorer As Form)
         AddressBookTry.Open(explorer)
@@ -271,6 +272,11 @@ Public Module AddressBookGroupsTry
         AddressBookTry.SelectRow(explorer, "Second User")
         AddressBookTry.CallExplorer(explorer, "RemoveUserFromGroup")
         AddressBookTry.PrintRows(explorer, "after remove")
+        AddressBookTry.SelectGroup(explorer, "LocalGroup", "Reception")
+        AddressBookTry.SelectRow(explorer, "Demo User")
+        explorer.BeginInvoke(New MethodInvoker(Sub() CType(AddressBookTry.Member(explorer, "ABUserOpenVCardButtonItem"), DevComponents.DotNetBar.ButtonItem).RaiseClick()))
+        AddressBookTry.CloseMessage(explorer)
+        Console.WriteLine("user vCard: " & String.Join(" ", File.ReadAllLines(Path.Combine(Path.GetTempPath(), "Demo User.vcf"))))
     End Sub
 End Module
 

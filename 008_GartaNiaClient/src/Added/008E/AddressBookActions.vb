@@ -31,7 +31,8 @@ Namespace ActionModel
         ''' <summary>
         ''' The user group jobs of the address book: a local group created under the selected group
         ''' or groups root (the name asked, a name in use refused with the client's message), a user
-        ''' added to the group Id, the users selected in the explorer removed from the group ParentId.
+        ''' added to the group Id, the users selected in the explorer removed from the group ParentId,
+        ''' the vCard of the user Id opened.
         ''' </summary>
         Protected Overrides Function ExecuteJob() As DialogResult
             Dim provider As Fundamentals.Model.Provider = Common.MyApplication.Provider
@@ -69,6 +70,11 @@ Namespace ActionModel
                     For Each user As UserInterface.Contact.UserAndGroupItem In contactExplorer.GetSelectedItems().OfType(Of UserInterface.Contact.UserAndGroupItem)().Where(Function(i) i.TableId = Fundamentals.Enums.TableId.User)
                         Fundamentals.Model.Users.Group.RemoveUser(provider, ParentId, user.Id)
                     Next
+                Case Fundamentals.Enums.Job.LoadUserVcard
+                    Dim user As Fundamentals.Model.Users.User = Fundamentals.Model.Users.User.LoadById(provider, Id)
+                    If user Is Nothing Then Return DialogResult.Cancel
+                    ContactAction.OpenVCard(user.DisplayName, New Fundamentals.Model.Users.VCard(user).ToString())
+                    Return DialogResult.OK
                 Case Else
                     Return DialogResult.Cancel
             End Select
