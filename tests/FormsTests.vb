@@ -4,7 +4,7 @@
 Public Class FormsTests
 
     <Fact>
-    Public Sub FormsExplorerListsFormFoldersAndForms_ANewFormFolderIsSavedUnderTheSelectedUnit()
+    Public Sub FormsExplorerListsFormFoldersAndForms_ANewFormFolderIsSavedUnderTheSelectedUnit_AFormIsFilledInThere()
         Dim port = ServerStandIn.FreePort()
         Dim dataFile = ServerStandIn.CopyData()
         Dim server = ServerStandIn.Start(port, dataFile, ServerStandIn.LogTo("FormsTests.server.log"))
@@ -20,6 +20,11 @@ Public Class FormsTests
         Dim data = XDocument.Load(dataFile)
         Dim folder = data.Root.Element("records").Elements("FormFolder").Single()
         Assert.Equal({"Applications", "2", "1"}, {CStr(folder.Attribute("name")), CStr(folder.Attribute("parentId")), CStr(folder.Attribute("parentType"))})
+        Assert.Contains("saved empty: False, @Validation_RequiredFieldsAreNotFilledOut" & vbLf, output)
+        Assert.Contains("window open: False" & vbLf, output)
+        Dim formData = data.Root.Element("records").Elements("FormData").Single()
+        Assert.Equal({"2", CStr(folder.Attribute("formFolderId")), "<customdata><subject>Broken window</subject><details>Room 12</details></customdata>"},
+                     {CStr(formData.Attribute("formId")), CStr(formData.Attribute("parentId")), CStr(formData.Attribute("customData"))})
     End Sub
 End Class
 
@@ -51,6 +56,23 @@ Public Module FormsTry
                       AllControls(box).OfType(Of Windows.Forms.Button)().First(Function(b) b.Text = "OK").PerformClick()
                   End Sub)
         Threading.Thread.Sleep(5000)
-        ExplorerTry.ShowChildren(explorer, legal, "Contracts")
+        Dim applications = ExplorerTry.ShowChildren(explorer, legal, "Applications")
+
+        ' A form filled in there (the new workflow form button's form): saved first with its mandatory
+        ' field empty, then filled in.
+        OnUi(explorer, Sub() tree.SelectedNode = applications)
+        Settle(explorer)
+        Dim formButton = OnUi(explorer, Function() CType(Member(explorer, "NewWorkflowFormButtonItem"), DevComponents.DotNetBar.ButtonItem).SubItems.Cast(Of DevComponents.DotNetBar.ButtonItem)().Single(Function(b) b.Text = "Request"))
+        explorer.BeginInvoke(New Windows.Forms.MethodInvoker(Sub() formButton.RaiseClick()))
+        Dim host = ExplorerTry.WaitForForm("DocumentBaseHost")
+        Dim design = CType(Member(host, "InnerControl"), Global.GartaNia.Client.UserInterface.BaseClasses.GartaNiaObjectDocumentBase)
+        Dim boxes = OnUi(host, Function() AllControls(design).OfType(Of Windows.Forms.TextBox)().ToDictionary(Function(b) b.Name))
+        OnUi(host, Sub() boxes("Details").Text = "Room 12")
+        Console.WriteLine("saved empty: " & OnUi(host, Function() design.ValidateAndSave()) & ", " &
+                          OnUi(host, Function() CType(Member(design, "DocumentBaseErrorProvider"), Windows.Forms.ErrorProvider).GetError(boxes("Subject"))))
+        OnUi(host, Sub() boxes("Subject").Text = "Broken window")
+        host.BeginInvoke(New Windows.Forms.MethodInvoker(Sub() AllControls(design).OfType(Of Windows.Forms.Button)().Single().PerformClick()))
+        Threading.Thread.Sleep(3000)
+        Console.WriteLine("window open: " & OnUi(explorer, Function() Windows.Forms.Application.OpenForms.OfType(Of Windows.Forms.Form)().Any(Function(f) f.GetType().Name = "DocumentBaseHost")))
     End Sub
 End Module

@@ -3,7 +3,9 @@
 ' folders: the forms of a designer's form folder (a group of the designer's tree, whose nodes the
 ' data's nodes hold) and the fields of a type are read from the Form and Field records of the data
 ' file, in the element form the client's model (MetaForms.Form, Field) writes; a new form folder (WFForm.FormFolder) is kept as a record
-' and as a node under its parent in the tree.
+' and as a node under its parent in the tree. The forms a user fills in (the new workflow form button) are
+' the Form records of their type, their fields the Field records of the form (formId); filled-in form data
+' (WFForm.FormData, its values in customData) is kept as FormData records.
 Partial Public Class JobHandler
 
     ''' <summary>
@@ -21,6 +23,20 @@ Partial Public Class JobHandler
                 Return _Data.Records("FormData").Any(Function(r) CStr(r.Attribute("formId")) = P_(p, "formId")).ToString()
             Case "FormFolder_Save"
                 Return SaveFormFolder(FirstObject(P_(p, "formFolder")), caller).ToString()
+            Case "MetaForm_FormLoadByTypeWithTitle"
+                Return ListAnswer(_Data.Records("Form").Where(Function(r) CStr(r.Attribute("type")) = P_(p, "type")).
+                                  OrderBy(Function(r) CStr(r.Attribute("label")), StringComparer.CurrentCultureIgnoreCase))
+            Case "MetaForm_FormLoadByFormId"
+                Return ObjectAnswer(_Data.FindRecord("Form", "id", P_(p, "id")))
+            Case "MetaForm_FieldLoadFieldsByFormId"
+                ' The fields a form's design places, in their order on the form.
+                Return ListAnswer(_Data.Records("Field").Where(Function(r) CStr(r.Attribute("formId")) = P_(p, "id")))
+            Case "FormData_Save"
+                Dim formData As XElement = FirstObject(P_(p, "formData"))
+                Stamp(formData, caller, CInt(If(CStr(formData.Attribute("formDataId")), "0")) <= 0)
+                Return StoreRecord(formData, "formDataId").ToString()
+            Case "FormDataLoad"
+                Return ObjectAnswer(_Data.FindRecord("FormData", "formDataId", P_(p, "formDataId")))
         End Select
         Return Nothing
     End Function

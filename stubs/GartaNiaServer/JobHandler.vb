@@ -235,7 +235,8 @@ Partial Public Class JobHandler
                 Return RunAdministrationJob(name, p, caller)
 
             ' ---- the forms explorer: the form designer's forms (JobHandler.Forms.vb) ----
-            Case "MetaForm_FormLoadByParentId", "MetaForm_FieldLoadByType", "MetaForm_InUse", "FormFolder_Save"
+            Case "MetaForm_FormLoadByParentId", "MetaForm_FieldLoadByType", "MetaForm_InUse", "FormFolder_Save",
+                 "MetaForm_FormLoadByTypeWithTitle", "MetaForm_FormLoadByFormId", "MetaForm_FieldLoadFieldsByFormId", "FormData_Save", "FormDataLoad"
                 Return RunFormsJob(name, p, caller)
 
             ' ---- what the user may do on a record (JobHandler.Permission.vb) ----

@@ -7,6 +7,38 @@ Namespace ActionModel
     ''' <summary>The jobs on the data of a meta form (a form's record).</summary>
     Public Class FormDataAction
         Inherits ActionBase
+
+        ''' <summary>
+        ''' The new workflow form button (job UsersPendingComments, the form in ActionId) opens a new
+        ''' filling-in of that form under the node Id/Type; opening a form data node (job
+        ''' FormDataAction) opens the saved data Id again. OK when saved; the data's id is then in
+        ''' ActionId.
+        ''' </summary>
+        Protected Overrides Function ExecuteJob() As System.Windows.Forms.DialogResult
+            Dim provider As Global.GartaNia.Fundamentals.Model.Provider = Common.MyApplication.Provider
+            Dim formData As Global.GartaNia.Fundamentals.Model.WFForm.FormData
+            Select Case Job
+                Case Global.GartaNia.Fundamentals.Enums.Job.UsersPendingComments
+                    formData = Global.GartaNia.Fundamentals.Model.WFForm.FormData.Create(provider)
+                    formData.FormId = ActionId
+                    formData.ParentId = Id
+                    formData.ParentType = Type
+                    If Type = Global.GartaNia.Fundamentals.Enums.NodeType.File Then formData.FileId = Id
+                Case Global.GartaNia.Fundamentals.Enums.Job.FormDataAction
+                    formData = Global.GartaNia.Fundamentals.Model.WFForm.FormData.LoadById(provider, Id)
+                Case Else
+                    Return System.Windows.Forms.DialogResult.Cancel
+            End Select
+            If formData Is Nothing OrElse formData.Form Is Nothing Then Return System.Windows.Forms.DialogResult.Cancel
+            Using design As New UserInterface.Designer.FormDataFormDesign(formData)
+                Dim result As System.Windows.Forms.DialogResult = CommonFunctions.OpenGartaniaObjectDocument(design.Key, design, Client.Label.GetLabelIfIsLabel(formData.Form.Label))
+                If result = System.Windows.Forms.DialogResult.OK Then
+                    ActionId = formData.FormDataId
+                    If Tree IsNot Nothing Then ActionTree.RefreshChildren(Tree, formData.ParentId, formData.ParentType)
+                End If
+                Return result
+            End Using
+        End Function
     End Class
 
     ''' <summary>The jobs on a favourite folder.</summary>
@@ -44,6 +76,62 @@ Namespace ActionModel
         Public Property ReportId As Integer
     End Class
 
+End Namespace
+
+Namespace Global.GartaNia.Client.UserInterface.Designer
+    ''' <summary>
+    ''' The form of a form's data: a box for each field of its form, under the field's label, holding
+    ''' the value kept in the data's custom data (an element named by the field). Saving with a
+    ''' mandatory field empty marks it with the client's message and saves nothing; else the values
+    ''' are written to the custom data and the data is saved.
+    ''' </summary>
+    Public Class FormDataFormDesign
+        Inherits Global.GartaNia.Client.UserInterface.BaseClasses.GartaNiaObjectDocumentBase
+
+        Private ReadOnly _Boxes As New List(Of KeyValuePair(Of Global.GartaNia.Fundamentals.Model.MetaForms.Field, System.Windows.Forms.TextBox))
+
+        Public Sub New(formData As Global.GartaNia.Fundamentals.Model.WFForm.FormData)
+            Me.FormData = formData
+            ObjectData = formData
+            Key = "FormData_" & If(formData.FormDataId > 0, formData.FormDataId.ToString(), Guid.NewGuid().ToString())
+            Size = New System.Drawing.Size(420, 300)
+            Dim saveButton As New System.Windows.Forms.Button() With {.Dock = System.Windows.Forms.DockStyle.Bottom, .Text = Global.GartaNia.Client.Label.GetLabel("@General_Save")}
+            Dim fields = If(formData.Form.CustomFields, New Global.GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Global.GartaNia.Fundamentals.Model.MetaForms.Field)())
+            ' Docked at the top in reverse, so the first field shows first.
+            For Each field As Global.GartaNia.Fundamentals.Model.MetaForms.Field In Enumerable.Reverse(fields)
+                Dim box As New System.Windows.Forms.TextBox() With {.Dock = System.Windows.Forms.DockStyle.Top, .Name = field.Name,
+                                                                    .Text = Global.GartaNia.Fundamentals.Model.GartaNiaObject.GetCustomDataValue(formData.CustomData, field.Name.ToLower())}
+                Controls.Add(box)
+                Controls.Add(New System.Windows.Forms.Label() With {.Dock = System.Windows.Forms.DockStyle.Top, .Text = Global.GartaNia.Client.Label.GetLabelIfIsLabel(field.Label)})
+                _Boxes.Insert(0, New KeyValuePair(Of Global.GartaNia.Fundamentals.Model.MetaForms.Field, System.Windows.Forms.TextBox)(field, box))
+            Next
+            Controls.Add(saveButton)
+            AddHandler saveButton.Click, Sub(sender As Object, e As EventArgs) SaveAndClose()
+        End Sub
+
+        Public ReadOnly Property FormData As Global.GartaNia.Fundamentals.Model.WFForm.FormData
+
+        Protected Overrides Function ObjectIsInDatabase() As Boolean
+            Return FormData.FormDataId > 0
+        End Function
+
+        Public Overrides Function ValidateAndSave() As Boolean
+            If IsReadOnly Then Return False
+            IsValidated = True
+            For Each item In _Boxes
+                Dim mandatory = item.Key.PropertySelection(Global.GartaNia.Fundamentals.Enums.Designer.PropertyType.Mandatory)
+                Dim isEmpty As Boolean = mandatory IsNot Nothing AndAlso mandatory.Value = "1" AndAlso String.IsNullOrWhiteSpace(item.Value.Text)
+                DocumentBaseErrorProvider.SetError(item.Value, If(isEmpty, Global.GartaNia.Client.Label.GetLabel("@Validation_RequiredFieldsAreNotFilledOut"), ""))
+                If isEmpty Then IsValidated = False
+            Next
+            If Not IsValidated Then Return False
+            FormData.CustomData = New System.Xml.Linq.XElement("customdata", _Boxes.Select(Function(item) New System.Xml.Linq.XElement(item.Key.Name.ToLower(), item.Value.Text.Trim()))).ToString(System.Xml.Linq.SaveOptions.DisableFormatting)
+            If String.IsNullOrEmpty(FormData.Name) Then FormData.Name = Global.GartaNia.Client.Label.GetLabelIfIsLabel(FormData.Form.Label)
+            FormData.Save()
+            AfterSaveSuccess()
+            Return True
+        End Function
+    End Class
 End Namespace
 
 Namespace Global.GartaNia.Client
