@@ -21,7 +21,7 @@ Public Class FormsTests
         Dim folder = data.Root.Element("records").Elements("FormFolder").Single()
         Assert.Equal({"Applications", "2", "1"}, {CStr(folder.Attribute("name")), CStr(folder.Attribute("parentId")), CStr(folder.Attribute("parentType"))})
         Assert.Contains("saved empty: False, @Validation_RequiredFieldsAreNotFilledOut" & vbLf, output)
-        Assert.Contains("window open: False" & vbLf, output)
+        Assert.Contains("window open: False" & vbLf & "shown again: Details=Room 12, Subject=Broken window" & vbLf, output)
         Dim formData = data.Root.Element("records").Elements("FormData").Single()
         Assert.Equal({"2", CStr(folder.Attribute("formFolderId")), "<customdata><subject>Broken window</subject><details>Room 12</details></customdata>"},
                      {CStr(formData.Attribute("formId")), CStr(formData.Attribute("parentId")), CStr(formData.Attribute("customData"))})
@@ -74,5 +74,13 @@ Public Module FormsTry
         host.BeginInvoke(New Windows.Forms.MethodInvoker(Sub() AllControls(design).OfType(Of Windows.Forms.Button)().Single().PerformClick()))
         Threading.Thread.Sleep(3000)
         Console.WriteLine("window open: " & OnUi(explorer, Function() Windows.Forms.Application.OpenForms.OfType(Of Windows.Forms.Form)().Any(Function(f) f.GetType().Name = "DocumentBaseHost")))
+
+        ' The saved form data opened again (the properties job of a form data item).
+        Dim reopen As New Global.GartaNia.Client.ActionModel.FormDataAction() With {.Job = Global.GartaNia.Fundamentals.Enums.Job.FormDataAction,
+            .Id = CType(Member(design, "FormData"), Global.GartaNia.Fundamentals.Model.WFForm.FormData).FormDataId}
+        explorer.BeginInvoke(New Windows.Forms.MethodInvoker(Sub() Call New Global.GartaNia.Client.ActionModel.Action(reopen).Execute()))
+        host = ExplorerTry.WaitForForm("DocumentBaseHost")
+        Console.WriteLine("shown again: " & OnUi(host, Function() String.Join(", ", AllControls(host).OfType(Of Windows.Forms.TextBox)().Select(Function(b) b.Name & "=" & b.Text))))
+        OnUi(host, Sub() host.Close())
     End Sub
 End Module
