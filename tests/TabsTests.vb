@@ -67,6 +67,7 @@ Public Class TabsTests
             If Not server.HasExited Then server.Kill()
         End Try
     End Sub
+
     <Fact>
     Public Sub OtherTabs_OpenBehindTheLicenceCheck()
         Dim port = ServerStandIn.FreePort()
@@ -145,11 +146,11 @@ Public Module TabsTry
 
     ''' <summary>
     ''' A web-service provider signed in as account (in one session) against the stand-in on port, or
-    ''' in the client's process against the client's server.
+    ''' (port 0) in the client's process against the client's server.
     ''' </summary>
     Public Function SignIn(port As Integer, account As String, password As String) As Providers.WebService.Provider
         Dim url = "http://127.0.0.1:" & port
-        If Global.GartaNia.ApplicationContext.CurrentWebServer Is Nothing Then Global.GartaNia.ApplicationContext.CreateWebServerApplicationContext(url, url)
+        If port > 0 Then Global.GartaNia.ApplicationContext.CreateWebServerApplicationContext(url, url)
         Dim oneSession = Session.WebServiceSession.Create()
         Dim user = Users.User.LoadByPassword(Providers.WebService.Provider.Create(oneSession), account, password, "")
         Return Providers.WebService.Provider.Create(oneSession, user, account, password)

@@ -1,9 +1,10 @@
 ' Stands in for the jobs of the GartaNia application server behind the client's other ribbon tabs
 ' (issue 20): the tasks (notifications of the task type) and their task lists and types, the alerts
 ' of a user and the subscriptions (alerts set on a document or file) that make them, the agenda
-' (committees, meetings, agenda items and the documents attached to them), the journal, digital
-' post, mail lists and external publishing. Each answers from the data file in the element form the
-' client's model writes and reads; what the client saves is stored and loaded back.
+' (committees, meetings, agenda items and the documents attached to them), the items filed under a
+' journal item, the digital post shipments and their messages, and the user information and groups
+' these tabs ask for. Each answers from the data file in the element form the client's model writes
+' and reads; what the client saves is stored and loaded back.
 Partial Public Class JobHandler
 
     Private Const TABLE_DOCUMENT As Integer = 10
@@ -16,7 +17,6 @@ Partial Public Class JobHandler
     Private Const MEETING_ENDED As Integer = 4
 
     ' Notification.FilterType, a flag each.
-    Private Const FILTER_ALL As Integer = 1
     Private Const FILTER_COMPLETED As Integer = 2
     Private Const FILTER_UNCOMPLETED As Integer = 4
     Private Const FILTER_OVERDUE As Integer = 8
