@@ -84,6 +84,26 @@ Public Class TabsTests
             If Not server.HasExited Then server.Kill()
         End Try
     End Sub
+    <Fact>
+    Public Sub MailLists_AListIsMadeUnderAFreeNameAndAListAndItsEntryAreDeleted()
+        Dim port = ServerStandIn.FreePort()
+        Dim data = ServerStandIn.CopyData()
+        Dim server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("TabsTests.server.log"))
+        Try
+            Dim output = ExplorerTry.RunInOwnProcess(port, "MailLists")
+            Assert.Contains("name of another list: @General_AnItemWithThatNameAlreadyExist", output)
+            Assert.Contains("mailing lists: Christmas cards, Newsletter", output)
+            Assert.Contains("entries of Christmas cards: 1, after the entry is deleted: 0", output)
+            Assert.Contains("mailing lists after Christmas cards is deleted: Newsletter", output)
+            Assert.DoesNotContain("failed", output)
+            Dim records = XDocument.Load(data).Root.Element("records")
+            Dim list = records.Elements("LetterMailingList").Single()
+            Assert.Equal({"Newsletter", "1"}, {"name", "createdBy"}.Select(Function(a) CStr(list.Attribute(a))))
+            Assert.Empty(records.Elements("LetterMailingListEntry"))
+        Finally
+            If Not server.HasExited Then server.Kill()
+        End Try
+    End Sub
 End Class
 
 ''' <summary>What the tries of the other tabs share: members by name, the forms a job opens.</summary>
@@ -311,5 +331,43 @@ Public Module OtherTabsTry
         Next
         Dim post = Member(explorer, "DigitalPostExplorer")
         Console.WriteLine("shipments: " & OnUi(explorer, Function() String.Join(", ", CType(Member(Member(post, "_Shipments"), "Items"), IEnumerable).Cast(Of DigitalPost.Shipment)().Select(Function(s) $"{s.MessageTitle} ({s.DocumentTitle})"))))
+    End Sub
+End Module
+
+''' <summary>
+''' Mail lists (the address book's letter mailing lists): demo makes a list with the ribbon's button,
+''' first under the name of another list (the form's own message), then under a free one; deletes
+''' the entry of the other list and that list (LetterMailingListEntryAction, LetterMailingListAction).
+''' </summary>
+Public Module MailListsTry
+    Public Sub Run(explorer As Form)
+        AddressBookTry.Open(explorer)
+        AddressBookTry.SelectRoot(explorer, "LetterMailingLists")
+        Dim host = AddressBookTry.OpenWindow(explorer, "AB_NewLetterMailingListButtonItem")
+        Dim field = OnUi(host, Function() CType(Member(host, "InnerControl"), Control))
+        Dim nameBox = CType(Member(field, "_NameBox"), TextBox)
+        OnUi(host, Sub() nameBox.Text = "Christmas cards")
+        ClickChildButton(field)
+        Console.WriteLine("name of another list: " & OnUi(host, Function() CType(Member(field, "DocumentBaseErrorProvider"), ErrorProvider).GetError(nameBox)))
+        OnUi(host, Sub() nameBox.Text = "Newsletter")
+        ClickChildButton(field)
+        Threading.Thread.Sleep(1000)
+        Dim list = AddressBookTry.SelectChild(explorer, "LetterMailingLists", "Christmas cards", "mailing lists")
+        Threading.Thread.Sleep(1000)
+        Dim entries = AddressBookTry.Rows(explorer).OfType(Of Global.GartaNia.Client.UserInterface.Contact.LetterMailinigListEntryItem)().ToList()
+        Dim tree = AddressBookTry.Tree(explorer)
+        Dim grid = AddressBookTry.Grid(explorer)
+        Dim listId = CType(list.Tag, Nodes.NodeBase).Id
+        Execute(explorer, New Global.GartaNia.Client.ActionModel.LetterMailingListEntryAction With {.Job = Global.GartaNia.Fundamentals.Enums.Job.DeleteLetterMailingListEntry,
+            .Id = entries.First().Id, .ParentId = listId, .Tree = tree, .Explorer = grid})
+        Console.WriteLine("entries of Christmas cards: {0}, after the entry is deleted: {1}", entries.Count, AddressBookTry.Rows(explorer).Count)
+        Execute(explorer, New Global.GartaNia.Client.ActionModel.LetterMailingListAction With {.Job = Global.GartaNia.Fundamentals.Enums.Job.DeleteLetterMailingList,
+            .Id = listId, .Type = Global.GartaNia.Fundamentals.Enums.NodeType.LetterMailingListNode, .Tree = tree, .Explorer = grid})
+        Console.WriteLine("mailing lists after Christmas cards is deleted: " & OnUi(explorer, Function() String.Join(", ", tree.GetLetterMailingListRootNode().Nodes.Cast(Of DevComponents.AdvTree.Node)().Select(Function(n) n.Text))))
+    End Sub
+
+    ''' <summary>Executes the action as the main window does.</summary>
+    Public Sub Execute(explorer As Form, job As Global.GartaNia.Client.ActionModel.ActionBase)
+        OnUi(explorer, Sub() Call New Global.GartaNia.Client.ActionModel.Action(job).Execute())
     End Sub
 End Module

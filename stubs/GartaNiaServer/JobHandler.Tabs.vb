@@ -2,9 +2,10 @@
 ' (issue 20): the tasks (notifications of the task type) and their task lists and types, the alerts
 ' of a user and the subscriptions (alerts set on a document or file) that make them, the agenda
 ' (committees, meetings, agenda items and the documents attached to them), the items filed under a
-' journal item, the digital post shipments and their messages, and the user information and groups
-' these tabs ask for. Each answers from the data file in the element form the client's model writes
-' and reads; what the client saves is stored and loaded back.
+' journal item, the digital post shipments and their messages, the letter mailing lists and their
+' entries, and the user information and groups these tabs ask for. Each answers from the data file
+' in the element form the client's model writes and reads; what the client saves is stored and
+' loaded back.
 Partial Public Class JobHandler
 
     Private Const TASK_STATUS_COMPLETED As Integer = 2
@@ -172,6 +173,35 @@ Partial Public Class JobHandler
                     DateTime.Parse(Attr(s, "c"), Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.AdjustToUniversal) <= till))
             Case "LoadMessagesByShipmentId"
                 Return ListAnswer(_Data.Records("Message").Where(Function(m) Attr(m, "shId") = P_(p, "shI")))
+
+            ' ---- letter mailing lists (the address book's) and their entries ----
+            Case "LetterMailingList_Save"
+                Return SaveRecord(FirstObject(P_(p, "letterMailingList")), "LetterMailingList", "letterMailingListId").ToString()
+            Case "LetterMailingList_LoadById"
+                Return ObjectAnswer(_Data.FindRecord("LetterMailingList", "letterMailingListId", P_(p, "id")))
+            Case "LetterMailingList_CheckName"
+                ' True when no other list has the name.
+                Return (Not _Data.Records("LetterMailingList").Any(Function(l) Attr(l, "letterMailingListId") <> P_(p, "id") AndAlso
+                    String.Equals(Attr(l, "name"), P_(p, "name").Trim(), StringComparison.OrdinalIgnoreCase))).ToString()
+            Case "LetterMailingList_Delete"
+                ' The list and its entries.
+                For Each record As XElement In _Data.Records("LetterMailingList").Concat(_Data.Records("LetterMailingListEntry")).
+                    Where(Function(r) Attr(r, "letterMailingListId") = P_(p, "letterMailingListId")).ToList()
+                    record.Remove()
+                Next
+                _Data.Save()
+                Return String.Empty
+            Case "LoadLetterMailingListEntryByLetterMailingListId"
+                Return ListAnswer(_Data.Records("LetterMailingListEntry").Where(Function(e) Attr(e, "letterMailingListId") = P_(p, "letterMailingListId")))
+            Case "LoadLetterMailingListEntryById"
+                Return ObjectAnswer(_Data.FindRecord("LetterMailingListEntry", "letterMailingListEntryId", P_(p, "id")))
+            Case "DeleteLetterMailingListEntry"
+                Dim entry As XElement = _Data.FindRecord("LetterMailingListEntry", "letterMailingListEntryId", P_(p, "letterMailingListEntryId"))
+                If entry IsNot Nothing Then
+                    entry.Remove()
+                    _Data.Save()
+                End If
+                Return String.Empty
         End Select
         Return Nothing
     End Function

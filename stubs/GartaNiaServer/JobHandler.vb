@@ -220,7 +220,9 @@ Partial Public Class JobHandler
                  "Agenda_CommitteeSave", "Agenda_CommitteeLoadById", "Agenda_MeetingSave", "Agenda_MeetingLoadById", "Agenda_Meeting_LoadByCommitteeId",
                  "Agenda_MeetingLoadUpcoming", "Agenda_MeetingLoadCompleted", "Agenda_CommitteeMemberLoadByCommitteeId", "AgendaItem_Save", "AgendaItem_LoadById", "GartaNia_Fundamentals_Provider_AgendaAttachment_Save",
                  "GartaNia_Fundamentals_Provider_AgendaAttachment_LoadById", "GartaNia_Fundamentals_Provider_AgendaAttachment_LoadByAgendaItemId",
-                 "GetOrganizationHierachyByItemId", "LoadSearchQuery", "LoadMessagesByShipmentId"
+                 "GetOrganizationHierachyByItemId", "LoadSearchQuery", "LoadMessagesByShipmentId",
+                 "LetterMailingList_Save", "LetterMailingList_LoadById", "LetterMailingList_CheckName", "LetterMailingList_Delete",
+                 "LoadLetterMailingListEntryByLetterMailingListId", "LoadLetterMailingListEntryById", "DeleteLetterMailingListEntry"
                 Return RunTabsJob(name, p, caller)
             ' ---- the administration windows: users, units, types, currencies, labels, menus, logs ... (JobHandler.Administration.vb) ----
             Case "User_Save", "OrganizationalUnitLoadLevel", "OrganizationalUnitSave", "DocumentType_Save", "Currency_Command_LoadAll", "Currency_Command_Save",

@@ -251,7 +251,7 @@ Namespace ActionModel
     End Class
 
     ''' <summary>The jobs on one entry of a letter mailing list.</summary>
-    Public Class LetterMailingListEntryAction
+    Partial Public Class LetterMailingListEntryAction
         Inherits ActionBase
     End Class
 
