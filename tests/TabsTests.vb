@@ -104,6 +104,24 @@ Public Class TabsTests
             If Not server.HasExited Then server.Kill()
         End Try
     End Sub
+    <Fact>
+    Public Sub DigitalPost_TheFailedAndTheSelectedMessagesOfAShipmentGoToThePostServiceAndAReceiptIsShown()
+        Dim port = ServerStandIn.FreePort()
+        Dim data = ServerStandIn.CopyData()
+        Dim server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("TabsTests.server.log"))
+        Try
+            Dim output = ExplorerTry.RunInOwnProcess(port, "DigitalPost")
+            Assert.Contains("messages: 1 DocumentConvertedToPDF, Failed; 2 DocumentConvertedToPDF, Failed; 3 DocumentConvertedToPDF (shipment 8)", output)
+            Assert.Contains("failed sent again: 1 Havn Shipping A/S DocumentConvertedToPDF, TechnicalReceiptReceived; 2 Bo Holm DocumentConvertedToPDF, ProcessedWithoutSending; 3 DocumentConvertedToPDF (shipment 2)", output)
+            Assert.Contains("selected sent: 1 Havn Shipping A/S DocumentConvertedToPDF, TechnicalReceiptReceived; 2 Bo Holm DocumentConvertedToPDF, ProcessedWithoutSending; 3 Nordic Property A/S DocumentConvertedToPDF, TechnicalReceiptReceived (shipment 4)", output)
+            Assert.Contains("message: Delivered to 30405060 as ", output)
+            Assert.DoesNotContain("failed:", output)
+            Dim delivered = XDocument.Load(data).Root.Element("records").Elements("DigitalPostDelivery")
+            Assert.Equal({"1 30405060 1002", "3 41526374 1002"}, delivered.Select(Function(d) $"{d.Attribute("messageId").Value} {d.Attribute("address").Value} {d.Attribute("documentId").Value}"))
+        Finally
+            If Not server.HasExited Then server.Kill()
+        End Try
+    End Sub
 End Class
 
 ''' <summary>What the tries of the other tabs share: members by name, the forms a job opens.</summary>
@@ -369,5 +387,39 @@ Public Module MailListsTry
     ''' <summary>Executes the action as the main window does.</summary>
     Public Sub Execute(explorer As Form, job As Global.GartaNia.Client.ActionModel.ActionBase)
         OnUi(explorer, Sub() Call New Global.GartaNia.Client.ActionModel.Action(job).Execute())
+    End Sub
+End Module
+
+''' <summary>
+''' Digital post: on the digital post tab demo sends the failed messages of the shipment again (the
+''' post service delivers to a company, a person without a CPR number is not subscribed), then the
+''' message selected in the explorer, and shows the receipt of a delivered message (DigitalPostAction).
+''' </summary>
+Public Module DigitalPostTry
+    Public Sub Run(explorer As Form)
+        OnUi(explorer, Sub() CType(Member(explorer, "DigitalPostButtonItem"), DevComponents.DotNetBar.BaseItem).RaiseClick())
+        Threading.Thread.Sleep(1000)
+        Dim post = Member(explorer, "DigitalPostExplorer")
+        Dim messages = CType(Member(post, "_Messages"), Global.GartaNia.Client.UserInterface.BaseClasses.ItemGridExplorer(Of DigitalPost.Message))
+        OnUi(explorer, Sub() post.SelectItem(1, Global.GartaNia.Fundamentals.Enums.NodeType.Shipment))
+        PrintMessages(explorer, "messages")
+        OnUi(explorer, Sub() CallMember(explorer, "DigitalPostRetryErroredButtonItem_Click", Nothing, EventArgs.Empty))
+        PrintMessages(explorer, "failed sent again")
+        OnUi(explorer, Sub()
+                           messages.SelectWhere(Function(m) m.Id = 3)
+                           CallMember(explorer, "DigitalPostRetrySelectedButtonItem_Click", Nothing, EventArgs.Empty)
+                       End Sub)
+        PrintMessages(explorer, "selected sent")
+        OnUi(explorer, Sub() messages.SelectWhere(Function(m) m.Id = 1))
+        explorer.BeginInvoke(New MethodInvoker(Sub() CallMember(explorer, "ShowReceiptDataButtonItem_Click", Nothing, EventArgs.Empty)))
+        AdministrationTry.PrintMessage()
+    End Sub
+
+    ''' <summary>Prints the messages of the selected shipment (id, recipient, status) and the shipment's status.</summary>
+    Private Sub PrintMessages(explorer As Form, title As String)
+        Dim post = Member(explorer, "DigitalPostExplorer")
+        Console.WriteLine(title & ": " & OnUi(explorer, Function() String.Join("; ", CType(Member(Member(post, "_Messages"), "Items"), IEnumerable).Cast(Of DigitalPost.Message)().
+            Select(Function(m) String.Join(" ", {m.Id.ToString(), m.ContactDisplayName, m.Status.ToString()}.Where(Function(t) t <> "")))) &
+            $" (shipment {CInt(CType(post.SelectedShipment, DigitalPost.Shipment).Status)})"))
     End Sub
 End Module

@@ -2,10 +2,10 @@
 ' (issue 20): the tasks (notifications of the task type) and their task lists and types, the alerts
 ' of a user and the subscriptions (alerts set on a document or file) that make them, the agenda
 ' (committees, meetings, agenda items and the documents attached to them), the items filed under a
-' journal item, the digital post shipments and their messages, the letter mailing lists and their
-' entries, and the user information and groups these tabs ask for. Each answers from the data file
-' in the element form the client's model writes and reads; what the client saves is stored and
-' loaded back.
+' journal item, the digital post shipments and their messages (sent through a stand-in of the post
+' service the server hands them to), the letter mailing lists and their entries, and the user
+' information and groups these tabs ask for. Each answers from the data file in the element form
+' the client's model writes and reads; what the client saves is stored and loaded back.
 Partial Public Class JobHandler
 
     Private Const TASK_STATUS_COMPLETED As Integer = 2
@@ -13,6 +13,13 @@ Partial Public Class JobHandler
     Private Const NODETYPE_AGENDA_MEETING As Integer = 79
     Private Const NODETYPE_AGENDA_COMMITTEE As Integer = 91
     Private Const MEETING_ENDED As Integer = 4
+    ' Message.StatusEnum and Shipment.StatusEnum of the digital post.
+    Private Const MESSAGE_NOT_SUBSCRIBED As Integer = 4
+    Private Const MESSAGE_SENT As Integer = 8
+    Private Const MESSAGE_FAILED As Integer = 32
+    Private Const SHIPMENT_RUNNING As Integer = 2
+    Private Const SHIPMENT_COMPLETED As Integer = 4
+    Private Const SHIPMENT_COMPLETED_WITH_ERRORS As Integer = 8
 
     ' Notification.FilterType, a flag each.
     Private Const FILTER_COMPLETED As Integer = 2
@@ -173,6 +180,19 @@ Partial Public Class JobHandler
                     DateTime.Parse(Attr(s, "c"), Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.AdjustToUniversal) <= till))
             Case "LoadMessagesByShipmentId"
                 Return ListAnswer(_Data.Records("Message").Where(Function(m) Attr(m, "shId") = P_(p, "shI")))
+            Case "LoadShipmentById"
+                Return ObjectAnswer(_Data.FindRecord("Shipment", "id", P_(p, "id")))
+            Case "LoadMessageById"
+                Return ObjectAnswer(_Data.FindRecord("Message", "id", P_(p, "id")))
+            Case "RetryShipmentMessages"
+                ' The failed messages of the shipment go to the post service again.
+                Dim failed As List(Of XElement) = _Data.Records("Message").Where(Function(m) Attr(m, "shId") = P_(p, "shipmentId") AndAlso (MessageStatus(m) And MESSAGE_FAILED) <> 0).ToList()
+                failed.ForEach(AddressOf SendByPost)
+                Return String.Empty
+            Case "RetryMessage"
+                Dim message As XElement = _Data.FindRecord("Message", "id", P_(p, "id"))
+                If message IsNot Nothing Then SendByPost(message)
+                Return String.Empty
 
             ' ---- letter mailing lists (the address book's) and their entries ----
             Case "LetterMailingList_Save"
@@ -381,6 +401,56 @@ Partial Public Class JobHandler
             _Data.Save()
         End If
     End Sub
+
+#End Region
+
+#Region " Digital post: the post service "
+
+    ''' <summary>
+    ''' The post service (a server of its own in production) as the application server uses it: a
+    ''' message whose recipient has a digital post address (a company's CVR number, a person's CPR
+    ''' number) is delivered into the recipient's post box (a DigitalPostDelivery record) and gets
+    ''' the technical receipt; a recipient without one is not subscribed (the message is processed
+    ''' without sending, to be printed); an unknown recipient fails. The shipment then is completed,
+    ''' completed with errors, or still running.
+    ''' </summary>
+    Private Sub SendByPost(ByVal message As XElement)
+        Dim contact As XElement = _Data.Records("Company").Concat(_Data.Records("Person")).FirstOrDefault(Function(c) Attr(c, "contactId") = Attr(message, "cId"))
+        Dim shipment As XElement = _Data.FindRecord("Shipment", "id", Attr(message, "shId"))
+        Dim status As Integer = MessageStatus(message) And Not (MESSAGE_FAILED Or MESSAGE_SENT Or MESSAGE_NOT_SUBSCRIBED)
+        message.SetAttributeValue("err", Nothing)
+        If contact Is Nothing Then
+            status = status Or MESSAGE_FAILED
+            message.SetAttributeValue("err", "Unknown recipient " & Attr(message, "cId"))
+        Else
+            Dim address As String = If(contact.Name.LocalName = "Company", Attr(contact, "cVR"), Attr(contact, "cpr"))
+            message.SetAttributeValue("cDN", Attr(contact, "displayName"))
+            message.SetAttributeValue("recipientSubscribed", address <> "")
+            If address = "" Then
+                status = status Or MESSAGE_NOT_SUBSCRIBED
+            Else
+                Dim uuid As String = Guid.NewGuid().ToString()
+                _Data.AddRecord(New XElement("DigitalPostDelivery", New XAttribute("messageId", Attr(message, "id")), New XAttribute("address", address),
+                    New XAttribute("documentId", If(shipment Is Nothing, "", Attr(shipment, "dId"))), New XAttribute("title", If(shipment Is Nothing, "", Attr(shipment, "m"))),
+                    New XAttribute("messageUUID", uuid), New XAttribute("delivered", DateTime.UtcNow.ToString("u"))))
+                status = status Or MESSAGE_SENT
+                message.SetAttributeValue("msgUID", uuid)
+                message.SetAttributeValue("tR", "Delivered to " & address & " as " & uuid)
+            End If
+        End If
+        message.SetAttributeValue("s", status)
+        message.SetAttributeValue("lastEdited", DateTime.UtcNow.ToString("u"))
+        If shipment IsNot Nothing Then
+            Dim messages As List(Of XElement) = _Data.Records("Message").Where(Function(m) Attr(m, "shId") = Attr(message, "shId")).ToList()
+            shipment.SetAttributeValue("s", If(messages.Any(Function(m) (MessageStatus(m) And MESSAGE_FAILED) <> 0), SHIPMENT_COMPLETED_WITH_ERRORS,
+                If(messages.All(Function(m) (MessageStatus(m) And (MESSAGE_SENT Or MESSAGE_NOT_SUBSCRIBED)) <> 0), SHIPMENT_COMPLETED, SHIPMENT_RUNNING)))
+        End If
+        _Data.Save()
+    End Sub
+
+    Private Shared Function MessageStatus(ByVal message As XElement) As Integer
+        Return CInt(If(Attr(message, "s") = "", "1", Attr(message, "s")))
+    End Function
 
 #End Region
 

@@ -222,7 +222,8 @@ Partial Public Class JobHandler
                  "GartaNia_Fundamentals_Provider_AgendaAttachment_LoadById", "GartaNia_Fundamentals_Provider_AgendaAttachment_LoadByAgendaItemId",
                  "GetOrganizationHierachyByItemId", "LoadSearchQuery", "LoadMessagesByShipmentId",
                  "LetterMailingList_Save", "LetterMailingList_LoadById", "LetterMailingList_CheckName", "LetterMailingList_Delete",
-                 "LoadLetterMailingListEntryByLetterMailingListId", "LoadLetterMailingListEntryById", "DeleteLetterMailingListEntry"
+                 "LoadLetterMailingListEntryByLetterMailingListId", "LoadLetterMailingListEntryById", "DeleteLetterMailingListEntry",
+                 "LoadShipmentById", "LoadMessageById", "RetryShipmentMessages", "RetryMessage"
                 Return RunTabsJob(name, p, caller)
             ' ---- the administration windows: users, units, types, currencies, labels, menus, logs ... (JobHandler.Administration.vb) ----
             Case "User_Save", "OrganizationalUnitLoadLevel", "OrganizationalUnitSave", "DocumentType_Save", "Currency_Command_LoadAll", "Currency_Command_Save",
