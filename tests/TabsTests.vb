@@ -122,6 +122,25 @@ Public Class TabsTests
             If Not server.HasExited Then server.Kill()
         End Try
     End Sub
+    <Fact>
+    Public Sub Journal_ItemsAreMadeAtTheTopAndUnderAnItemUnderFreeNamesAndOneIsDeleted()
+        Dim port = ServerStandIn.FreePort()
+        Dim data = ServerStandIn.CopyData()
+        Dim server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("TabsTests.server.log"))
+        Try
+            Dim output = ExplorerTry.RunInOwnProcess(port, "Journal")
+            Assert.Contains("name of another item: @General_AnItemWithThatNameAlreadyExist", output)
+            Assert.Contains("journal: Contracts, Leases", output)
+            Assert.Contains("children of Contracts: Rental", output)
+            Assert.Contains("journal after Leases is deleted: Contracts", output)
+            Assert.DoesNotContain("failed:", output)
+            Dim items = XDocument.Load(data).Root.Element("records").Elements("TaxonomyItem").ToList()
+            Assert.Equal({"Contracts K01 0", "Rental K01.1 " & items.First().Attribute("id").Value},
+                         items.Select(Function(i) $"{i.Attribute("displayName").Value} {i.Attribute("alias").Value} {i.Attribute("parentId").Value}"))
+        Finally
+            If Not server.HasExited Then server.Kill()
+        End Try
+    End Sub
 End Class
 
 ''' <summary>What the tries of the other tabs share: members by name, the forms a job opens.</summary>
@@ -422,4 +441,48 @@ Public Module DigitalPostTry
             Select(Function(m) String.Join(" ", {m.Id.ToString(), m.ContactDisplayName, m.Status.ToString()}.Where(Function(t) t <> "")))) &
             $" (shipment {CInt(CType(post.SelectedShipment, DigitalPost.Shipment).Status)})"))
     End Sub
+End Module
+
+''' <summary>
+''' Journal: demo makes the journal items Contracts and (first under Contracts' name: the form's own
+''' message) Leases at the top, Rental under Contracts, and deletes Leases (TaxonomyAction).
+''' </summary>
+Public Module JournalTry
+    Public Sub Run(explorer As Form)
+        OnUi(explorer, Sub() CType(Member(explorer, "JournalButtonItem"), DevComponents.DotNetBar.BaseItem).RaiseClick())
+        Dim tree = CType(Member(explorer, "JournalTree"), DevComponents.AdvTree.AdvTree)
+        Dim host As Form = Nothing
+        Dim field = NewItem(explorer, host, "K01", "Contracts")
+        field = NewItem(explorer, host, "K02", "contracts")
+        Console.WriteLine("name of another item: " & OnUi(host, Function() CType(Member(field, "DocumentBaseErrorProvider"), ErrorProvider).GetError(CType(Member(field, "_NameBox"), Control))))
+        OnUi(host, Sub() CType(Member(field, "_NameBox"), TextBox).Text = "Leases")
+        ClickChildButton(field)
+        Threading.Thread.Sleep(1000)
+        Console.WriteLine("journal: " & TopLevel(explorer, tree))
+        Dim contracts = OnUi(explorer, Function() tree.Nodes.Cast(Of DevComponents.AdvTree.Node)().First(Function(n) n.Text = "Contracts"))
+        OnUi(explorer, Sub() tree.SelectedNode = contracts)
+        NewItem(explorer, host, "K01.1", "Rental")
+        ExplorerTry.ShowChildren(explorer, contracts, "Rental")
+        Dim leases = OnUi(explorer, Function() CType(tree.Nodes.Cast(Of DevComponents.AdvTree.Node)().First(Function(n) n.Text = "Leases").Tag, Nodes.NodeBase))
+        MailListsTry.Execute(explorer, New Global.GartaNia.Client.ActionModel.TaxonomyAction With {.Job = Global.GartaNia.Fundamentals.Enums.Job.JournalItemDelete,
+            .Id = leases.Id, .Type = leases.NodeType, .ParentId = 0, .Tree = tree})
+        Console.WriteLine("journal after Leases is deleted: " & TopLevel(explorer, tree))
+    End Sub
+
+    ''' <summary>Clicks the journal's new-item button, fills the form and saves it; the form's inner control.</summary>
+    Private Function NewItem(explorer As Form, ByRef host As Form, [alias] As String, name As String) As Control
+        explorer.BeginInvoke(New MethodInvoker(Sub() CType(Member(explorer, "JournalCreateButtonItem"), DevComponents.DotNetBar.BaseItem).RaiseClick()))
+        Dim field = WaitForObjectForm(host)
+        OnUi(host, Sub()
+                       CType(Member(field, "_AliasBox"), TextBox).Text = [alias]
+                       CType(Member(field, "_NameBox"), TextBox).Text = name
+                   End Sub)
+        ClickChildButton(field)
+        Threading.Thread.Sleep(1000)
+        Return field
+    End Function
+
+    Private Function TopLevel(explorer As Form, tree As DevComponents.AdvTree.AdvTree) As String
+        Return OnUi(explorer, Function() String.Join(", ", tree.Nodes.Cast(Of DevComponents.AdvTree.Node)().Select(Function(n) n.Text)))
+    End Function
 End Module

@@ -1,17 +1,20 @@
 ' Stands in for the jobs of the GartaNia application server behind the client's other ribbon tabs
 ' (issue 20): the tasks (notifications of the task type) and their task lists and types, the alerts
 ' of a user and the subscriptions (alerts set on a document or file) that make them, the agenda
-' (committees, meetings, agenda items and the documents attached to them), the items filed under a
-' journal item, the digital post shipments and their messages (sent through a stand-in of the post
-' service the server hands them to), the letter mailing lists and their entries, and the user
-' information and groups these tabs ask for. Each answers from the data file in the element form
-' the client's model writes and reads; what the client saves is stored and loaded back.
+' (committees, meetings, agenda items and the documents attached to them), the journal's items and
+' the items filed under a journal item, the digital post shipments and their messages (sent through
+' a stand-in of the post service the server hands them to), the letter mailing lists and their
+' entries, and the user information and groups these tabs ask for. Each answers from the data file
+' in the element form the client's model writes and reads; what the client saves is stored and
+' loaded back.
 Partial Public Class JobHandler
 
     Private Const TASK_STATUS_COMPLETED As Integer = 2
     Private Const ALERT_EVENT_NOTIFICATION As Integer = 5
     Private Const NODETYPE_AGENDA_MEETING As Integer = 79
     Private Const NODETYPE_AGENDA_COMMITTEE As Integer = 91
+    Private Const NODETYPE_JOURNAL_ITEM As Integer = 49
+    Private Const NODETYPE_JOURNAL_TOP As Integer = 380
     Private Const MEETING_ENDED As Integer = 4
     ' Message.StatusEnum and Shipment.StatusEnum of the digital post.
     Private Const MESSAGE_NOT_SUBSCRIBED As Integer = 4
@@ -192,6 +195,31 @@ Partial Public Class JobHandler
             Case "RetryMessage"
                 Dim message As XElement = _Data.FindRecord("Message", "id", P_(p, "id"))
                 If message IsNot Nothing Then SendByPost(message)
+                Return String.Empty
+
+            ' ---- the journal's items (taxonomy items: a topic may be chosen for a file or document, a folder holds topics) ----
+            Case "Taxonomy_Save"
+                Dim saved As New XElement("TaxonomyItem", New XAttribute("id", P_(p, "id")), New XAttribute("parentId", P_(p, "parentId")),
+                    New XAttribute("alias", P_(p, "sAlias")), New XAttribute("displayName", P_(p, "displayName")), New XAttribute("description", P_(p, "description")),
+                    New XAttribute("selectionAllowed", P_(p, "selectionAllowed")), New XAttribute("synchronizeSource", P_(p, "synchronizeSource")),
+                    New XAttribute("synchronizeIdentifier", P_(p, "synchronizeIdentifier")))
+                Return SaveRecord(saved, "TaxonomyItem", "id").ToString()
+            Case "Taxonomy_LoadById"
+                Return ObjectAnswer(_Data.FindRecord("TaxonomyItem", "id", P_(p, "itemId")))
+            Case "Taxonomy_CheckName"
+                ' True when no other item under the same parent has the name or the alias.
+                Return (Not _Data.Records("TaxonomyItem").Any(Function(i) Attr(i, "id") <> P_(p, "itemId") AndAlso Attr(i, "parentId") = P_(p, "parentId") AndAlso
+                    (String.Equals(Attr(i, "displayName"), P_(p, "name"), StringComparison.OrdinalIgnoreCase) OrElse (P_(p, "alias") <> "" AndAlso Attr(i, "alias") = P_(p, "alias"))))).ToString()
+            Case "Taxonomy_Delete"
+                ' The item and the items below it.
+                Dim ids As New HashSet(Of String) From {P_(p, "itemId")}
+                Dim found As Integer
+                Do
+                    found = ids.Count
+                    ids.UnionWith(_Data.Records("TaxonomyItem").Where(Function(i) ids.Contains(Attr(i, "parentId"))).Select(Function(i) Attr(i, "id")).ToList())
+                Loop While ids.Count > found
+                _Data.Records("TaxonomyItem").Where(Function(i) ids.Contains(Attr(i, "id"))).ToList().ForEach(Sub(i) i.Remove())
+                _Data.Save()
                 Return String.Empty
 
             ' ---- letter mailing lists (the address book's) and their entries ----
@@ -401,6 +429,26 @@ Partial Public Class JobHandler
             _Data.Save()
         End If
     End Sub
+
+#End Region
+
+#Region " Journal "
+
+    ''' <summary>
+    ''' The journal tree's level under a journal item (parentType JournalItem), or its top level
+    ''' (parentType Item, parent 0): the journal items as JournalItemNode elements. Nothing for the
+    ''' levels of other trees.
+    ''' </summary>
+    Private Function JournalTreeLevel(ByVal p As Dictionary(Of String, String)) As IEnumerable(Of XElement)
+        Dim parentType As Integer = CInt(P_(p, "parentType"))
+        If parentType <> NODETYPE_JOURNAL_TOP AndAlso parentType <> NODETYPE_JOURNAL_ITEM Then Return Nothing
+        Dim parentId As String = If(parentType = NODETYPE_JOURNAL_TOP, "0", P_(p, "parentId"))
+        Dim items As List(Of XElement) = _Data.Records("TaxonomyItem").ToList()
+        Return items.Where(Function(i) Attr(i, "parentId") = parentId).Select(Function(i) New XElement("JournalItemNode",
+            New XAttribute("id", Attr(i, "id")), New XAttribute("name", Attr(i, "displayName")), New XAttribute("alias", Attr(i, "alias")),
+            New XAttribute("parent", parentId), New XAttribute("parentNodeType", If(parentId = "0", NODETYPE_JOURNAL_TOP, NODETYPE_JOURNAL_ITEM)),
+            New XAttribute("nodeType", NODETYPE_JOURNAL_ITEM), New XAttribute("hasChildren", If(items.Any(Function(c) Attr(c, "parentId") = Attr(i, "id")), "1", "0")))).ToList()
+    End Function
 
 #End Region
 

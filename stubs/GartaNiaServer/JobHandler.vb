@@ -138,6 +138,8 @@ Partial Public Class JobHandler
             Case "NodeBase_LoadTreeLevel"
                 Dim addressBookLevel As IEnumerable(Of XElement) = AddressBookTreeLevel(p)
                 If addressBookLevel IsNot Nothing Then Return ListAnswer(addressBookLevel)
+                Dim journalLevel As IEnumerable(Of XElement) = JournalTreeLevel(p)
+                If journalLevel IsNot Nothing Then Return ListAnswer(journalLevel)
                 Return ListAnswer(TreeLevel(CInt(P_(p, "parentId")), CInt(P_(p, "parentType")), P_(p, "showDocuments") = "1"))
             Case "NodeBase_LoadByIdAndType"
                 Return ObjectAnswer(WithHasChildren(_Data.Nodes.FirstOrDefault(Function(n) CStr(n.Attribute("id")) = P_(p, "id") AndAlso CStr(n.Attribute("nodeType")) = P_(p, "nodeType")), True))
@@ -223,7 +225,8 @@ Partial Public Class JobHandler
                  "GetOrganizationHierachyByItemId", "LoadSearchQuery", "LoadMessagesByShipmentId",
                  "LetterMailingList_Save", "LetterMailingList_LoadById", "LetterMailingList_CheckName", "LetterMailingList_Delete",
                  "LoadLetterMailingListEntryByLetterMailingListId", "LoadLetterMailingListEntryById", "DeleteLetterMailingListEntry",
-                 "LoadShipmentById", "LoadMessageById", "RetryShipmentMessages", "RetryMessage"
+                 "LoadShipmentById", "LoadMessageById", "RetryShipmentMessages", "RetryMessage",
+                 "Taxonomy_Save", "Taxonomy_LoadById", "Taxonomy_CheckName", "Taxonomy_Delete"
                 Return RunTabsJob(name, p, caller)
             ' ---- the administration windows: users, units, types, currencies, labels, menus, logs ... (JobHandler.Administration.vb) ----
             Case "User_Save", "OrganizationalUnitLoadLevel", "OrganizationalUnitSave", "DocumentType_Save", "Currency_Command_LoadAll", "Currency_Command_Save",

@@ -276,7 +276,7 @@ Namespace ActionModel
     End Class
 
     ''' <summary>The taxonomy jobs.</summary>
-    Public Class TaxonomyAction
+    Partial Public Class TaxonomyAction
         Inherits ActionBase
     End Class
 

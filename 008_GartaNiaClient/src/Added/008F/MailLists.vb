@@ -84,7 +84,7 @@ Namespace UserInterface.Contact
     ''' and whether it is shared with the other users.
     ''' </summary>
     Public Class LetterMailingListEditField
-        Inherits BaseClasses.GartaNiaObjectDocumentBase
+        Inherits BaseClasses.NamedItemEditField
 
         Private ReadOnly _List As Fundamentals.Model.LetterMailing.LetterMailingList
         Private ReadOnly _NameBox As New TextBox() With {.Dock = DockStyle.Top, .MaxLength = Fundamentals.Model.LetterMailing.LetterMailingList.NameMaxLength}
@@ -100,21 +100,39 @@ Namespace UserInterface.Contact
         End Sub
 
         Public Overrides Function ValidateAndSave() As Boolean
-            Dim name As String = _NameBox.Text.Trim()
-            Dim fault As String = String.Empty
-            If name = String.Empty Then
-                fault = Client.Label.GetLabel("@General_FieldIsMandatory")
-            ElseIf Not Fundamentals.Model.LetterMailing.LetterMailingList.CheckName(Provider, _List.LetterMailingListId, name) Then
-                fault = Client.Label.GetLabel("@General_AnItemWithThatNameAlreadyExist")
-            End If
-            DocumentBaseErrorProvider.SetError(_NameBox, fault)
-            IsValidated = fault = String.Empty
-            If Not IsValidated Then Return False
+            Dim name As String = FreeName(_NameBox, Function(n) Fundamentals.Model.LetterMailing.LetterMailingList.CheckName(Provider, _List.LetterMailingListId, n))
+            If name Is Nothing Then Return False
             _List.Name = name
             _List.IsShared = _SharedBox.Checked
             _List.Save()
             AfterSaveSuccess()
             Return True
+        End Function
+    End Class
+
+End Namespace
+
+Namespace UserInterface.BaseClasses
+
+    ''' <summary>The form of an item whose name must be filled in and must not be another item's.</summary>
+    Public MustInherit Class NamedItemEditField
+        Inherits GartaNiaObjectDocumentBase
+
+        ''' <summary>
+        ''' The trimmed name in the box when it is filled in and isFree accepts it; else Nothing, and the
+        ''' box says why (the field is mandatory, or another item has the name).
+        ''' </summary>
+        Protected Function FreeName(nameBox As TextBox, isFree As Func(Of String, Boolean)) As String
+            Dim name As String = nameBox.Text.Trim()
+            Dim fault As String = String.Empty
+            If name = String.Empty Then
+                fault = Client.Label.GetLabel("@General_FieldIsMandatory")
+            ElseIf Not isFree(name) Then
+                fault = Client.Label.GetLabel("@General_AnItemWithThatNameAlreadyExist")
+            End If
+            DocumentBaseErrorProvider.SetError(nameBox, fault)
+            IsValidated = fault = String.Empty
+            Return If(IsValidated, name, Nothing)
         End Function
     End Class
 
