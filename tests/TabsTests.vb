@@ -141,6 +141,55 @@ Public Class TabsTests
             If Not server.HasExited Then server.Kill()
         End Try
     End Sub
+    <Fact>
+    Public Sub Signing_ADocumentIsSentForSigningToTheSigningServiceAndTheEnvelopeIsKept()
+        Dim signingPort = ServerStandIn.FreePort()
+        Dim signingUrl = $"http://127.0.0.1:{signingPort}/"
+        Dim signing As New Process With {.StartInfo = New ProcessStartInfo("mono", $"""{Path.Combine(ServerStandIn.Folder, "..", "SigningApi", "bin", "Debug", "SigningApi.exe")}"" {signingPort} gartania access-key") With {
+            .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True}}
+        signing.Start()
+        Dim port = ServerStandIn.FreePort()
+        Dim data = ServerStandIn.CopyData()
+        Dim server As Process = Nothing
+        Try
+            ' The installation's account at the signing service, and the settings that lead 044 to it.
+            Dim apiKey = Guid.NewGuid()
+            For attempt = 1 To 50
+                Try
+                    SigningServer.Account.CreateAccount(signingUrl, "gartania", "access-key", apiKey, "42", "Example Ltd")
+                    Exit For
+                Catch ex As Exception When attempt < 50
+                    Threading.Thread.Sleep(200)
+                End Try
+            Next
+            Dim content = Text.Encoding.UTF8.GetBytes("Balance sheet 2025: assets 1,200, liabilities 800")
+            Dim document = XDocument.Load(data)
+            document.Root.Element("settings").Add(From setting In {({"607", signingUrl}), ({"2718", "42"}), ({"2719", apiKey.ToString()})}
+                                                  Select New XElement("Value", New XAttribute("setting", setting(0)), New XAttribute("value", setting(1)), New XAttribute("userValue", ""), New XAttribute("allowUserSetting", "0")))
+            ' The document's record (as the client's model writes it) and the content of its active version.
+            document.Root.Element("records").Add(XElement.Parse("<Document id=""1002"" parentId=""101"" parentType=""3"" fileId=""101"" fileStatus=""0"" title=""Balance sheet"" phraseMergeType=""0"" DocumentTypeId=""1"" extension=""xlsx"" created=""2026-11-02 09:15:00Z"" lastEdited=""2026-11-02 09:15:00Z"" lastUsed=""2026-11-02 09:15:00Z"" type=""0"" number="""" published=""0001-01-01 00:00:00Z"" offlineState=""0"" deletedDate=""0001-01-01 00:00:00Z"" properties_LastEdited=""2026-11-02 09:15:00Z"" attachmentCount=""0"" linkType=""0"" disableMerge=""0"" documentUsageType=""0"" checkOutDate=""0001-01-01 00:00:00Z"" isUsedAsLetterMergeSource=""0"" isLetterMergeSourceShortcut=""0"" canViewDocument=""1"" enableArchiving=""0"" automaticDiscardingState=""0"" automaticDiscardedDate=""0001-01-01 00:00:00Z"" deliveryType=""0"" permissionRootRecordId=""0"" permissionRootTableId=""0"" permissionsDisconnected=""0"" identityType=""0"" sqlServerUtcDate=""2026-11-02 09:15:00Z"" visitStatus=""0"" documentDirection=""0"" publicAccess=""0"" publicAccessStatus=""0"" certifiedBySigning=""0""><referencedExcelDocuments /></Document>"))
+            document.Root.Element("records").Add(New XElement("DocumentContent", New XAttribute("path", "balance-sheet.xlsx"), New XAttribute("extension", "xlsx"), New XAttribute("content", Convert.ToBase64String(content))))
+            document.Root.Element("records").Elements("DocumentVersion").Single(Function(v) v.Attribute("id").Value = "5003").SetAttributeValue("contentPath", "balance-sheet.xlsx")
+            document.Save(data)
+            server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("TabsTests.server.log"))
+
+            Dim output = ExplorerTry.RunInOwnProcess(port, "Signing")
+            Assert.Contains("without an e-mail address: @General_FieldIsMandatory", output)
+            Assert.DoesNotContain("failed:", output)
+            Using web As New Net.WebClient()
+                web.Headers("apikey") = apiKey.ToString()
+                Dim sent = Assert.Single(Newtonsoft.Json.Linq.JArray.Parse(web.DownloadString(signingUrl & "42/envelopes")))
+                Assert.Equal({"Balance sheet", "1", "Anne Berg", "anne@havn.example"},
+                             {sent("MessageSubject").ToString(), sent("Status").ToString(), sent("Signers")(0)("Name").ToString(), sent("Signers")(0)("Email").ToString()})
+                Assert.Equal(content, web.DownloadData(signingUrl & "blobs/" & sent("EnvelopeId").ToString()))
+                Dim kept = XDocument.Load(data).Root.Element("records").Elements("Envelope").Single()
+                Assert.Equal({sent("EnvelopeId").ToString(), "1002", "1"}, {"envelopeId", "mainDocumentDocumentId", "createdById"}.Select(Function(a) kept.Attribute(a).Value))
+            End Using
+        Finally
+            If server IsNot Nothing AndAlso Not server.HasExited Then server.Kill()
+            If Not signing.HasExited Then signing.Kill()
+        End Try
+    End Sub
 End Class
 
 ''' <summary>What the tries of the other tabs share: members by name, the forms a job opens.</summary>
@@ -485,4 +534,30 @@ Public Module JournalTry
     Private Function TopLevel(explorer As Form, tree As DevComponents.AdvTree.AdvTree) As String
         Return OnUi(explorer, Function() String.Join(", ", tree.Nodes.Cast(Of DevComponents.AdvTree.Node)().Select(Function(n) n.Text)))
     End Function
+End Module
+
+''' <summary>
+''' Signing: demo selects the document Balance sheet and asks for its electronic signing with the
+''' ribbon's button; first without the signer's e-mail address (the form's own message), then to Anne
+''' Berg (DocumentSigning: through 044 to the signing service).
+''' </summary>
+Public Module SigningTry
+    Public Sub Run(explorer As Form)
+        SelectAnnualAccounts(explorer)
+        Dim grid = Member(explorer, "OUTreeExplorer")
+        OnUi(explorer, Sub()
+                           grid.SelectItem(1002, Global.GartaNia.Fundamentals.Enums.NodeType.Document)
+                           grid.FocusGrid()
+                       End Sub)
+        Threading.Thread.Sleep(1000)
+        explorer.BeginInvoke(New MethodInvoker(Sub() CType(Member(explorer, "SignelectronicallyButtonItem"), DevComponents.DotNetBar.BaseItem).RaiseClick()))
+        Dim host As Form = Nothing
+        Dim field = WaitForObjectForm(host)
+        OnUi(host, Sub() CType(Member(field, "_NameBox"), TextBox).Text = "Anne Berg")
+        ClickChildButton(field)
+        Console.WriteLine("without an e-mail address: " & OnUi(host, Function() CType(Member(field, "DocumentBaseErrorProvider"), ErrorProvider).GetError(CType(Member(field, "_EmailBox"), Control))))
+        OnUi(host, Sub() CType(Member(field, "_EmailBox"), TextBox).Text = "anne@havn.example")
+        ClickChildButton(field)
+        Threading.Thread.Sleep(3000)
+    End Sub
 End Module

@@ -3,10 +3,10 @@
 ' of a user and the subscriptions (alerts set on a document or file) that make them, the agenda
 ' (committees, meetings, agenda items and the documents attached to them), the journal's items and
 ' the items filed under a journal item, the digital post shipments and their messages (sent through
-' a stand-in of the post service the server hands them to), the letter mailing lists and their
-' entries, and the user information and groups these tabs ask for. Each answers from the data file
-' in the element form the client's model writes and reads; what the client saves is stored and
-' loaded back.
+' a stand-in of the post service the server hands them to), the envelopes sent for signing, the
+' letter mailing lists and their entries, and the user information and groups these tabs ask for.
+' Each answers from the data file in the element form the client's model writes and reads; what the
+' client saves is stored and loaded back.
 Partial Public Class JobHandler
 
     Private Const TASK_STATUS_COMPLETED As Integer = 2
@@ -221,6 +221,20 @@ Partial Public Class JobHandler
                 _Data.Records("TaxonomyItem").Where(Function(i) ids.Contains(Attr(i, "id"))).ToList().ForEach(Sub(i) i.Remove())
                 _Data.Save()
                 Return String.Empty
+
+            ' ---- signing: the envelopes sent for signing (the signing service keeps their signers and documents) ----
+            Case "Envelope_Save"
+                Dim envelope As XElement = FirstObject(P_(p, "envelope"))
+                If Attr(envelope, "internalEnvelopeId") = "" OrElse Attr(envelope, "internalEnvelopeId") = "0" Then
+                    envelope.SetAttributeValue("createdById", userId)
+                    envelope.SetAttributeValue("created", DateTime.UtcNow.ToString("u"))
+                End If
+                Return SaveRecord(New XElement("Envelope", envelope.Attributes(), envelope.Elements()), "Envelope", "internalEnvelopeId").ToString()
+            Case "Envelope_LoadById"
+                Return ObjectAnswer(_Data.FindRecord("Envelope", "internalEnvelopeId", P_(p, "internalEnvelopeId")))
+            Case "Envelope_LoadActive"
+                ' Created and running envelopes.
+                Return ListAnswer(_Data.Records("Envelope").Where(Function(e) {"0", "1"}.Contains(Attr(e, "status"))))
 
             ' ---- letter mailing lists (the address book's) and their entries ----
             Case "LetterMailingList_Save"

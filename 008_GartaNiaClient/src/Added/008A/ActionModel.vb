@@ -113,10 +113,11 @@ Namespace ActionModel
         ''' <summary>
         ''' Edits the properties of the document Id (DocumentShowDetail and the edit jobs) or shows
         ''' them read only (the view jobs); other jobs are not document form jobs. A new agenda
-        ''' item (a document of a meeting) is the agenda's job.
+        ''' item (a document of a meeting) is the agenda's job, a signing request DocumentSigning's.
         ''' </summary>
         Protected Overrides Function ExecuteJob() As DialogResult
             If Job = Fundamentals.Enums.Job.AddToDictionaryDualNode Then Return AgendaAction.NewAgendaItem(Me)
+            If DocumentSigning.SigningTypeOfJob.ContainsKey(Job) Then Return DocumentSigning.RequestSigning(Me)
             Dim document As Fundamentals.Model.Document = If(Me.Document, Fundamentals.Model.Document.LoadById(Common.MyApplication.Provider, Id))
             If SkipPermissionCheck = False AndAlso CanViewDocument(document) <> ReasonForbiddenShow.None Then Return DialogResult.Cancel
             Dim canEdit As Boolean = CommonFunctions.DocumentPermission(Id).HasPermission(Fundamentals.Enums.Function.Document_EditProperties)
