@@ -163,13 +163,10 @@ Public Class TabsTests
                 End Try
             Next
             Dim content = Text.Encoding.UTF8.GetBytes("Balance sheet 2025: assets 1,200, liabilities 800")
+            AddBalanceSheetContent(data, content)
             Dim document = XDocument.Load(data)
             document.Root.Element("settings").Add(From setting In {({"607", signingUrl}), ({"2718", "42"}), ({"2719", apiKey.ToString()})}
                                                   Select New XElement("Value", New XAttribute("setting", setting(0)), New XAttribute("value", setting(1)), New XAttribute("userValue", ""), New XAttribute("allowUserSetting", "0")))
-            ' The document's record (as the client's model writes it) and the content of its active version.
-            document.Root.Element("records").Add(XElement.Parse("<Document id=""1002"" parentId=""101"" parentType=""3"" fileId=""101"" fileStatus=""0"" title=""Balance sheet"" phraseMergeType=""0"" DocumentTypeId=""1"" extension=""xlsx"" created=""2026-11-02 09:15:00Z"" lastEdited=""2026-11-02 09:15:00Z"" lastUsed=""2026-11-02 09:15:00Z"" type=""0"" number="""" published=""0001-01-01 00:00:00Z"" offlineState=""0"" deletedDate=""0001-01-01 00:00:00Z"" properties_LastEdited=""2026-11-02 09:15:00Z"" attachmentCount=""0"" linkType=""0"" disableMerge=""0"" documentUsageType=""0"" checkOutDate=""0001-01-01 00:00:00Z"" isUsedAsLetterMergeSource=""0"" isLetterMergeSourceShortcut=""0"" canViewDocument=""1"" enableArchiving=""0"" automaticDiscardingState=""0"" automaticDiscardedDate=""0001-01-01 00:00:00Z"" deliveryType=""0"" permissionRootRecordId=""0"" permissionRootTableId=""0"" permissionsDisconnected=""0"" identityType=""0"" sqlServerUtcDate=""2026-11-02 09:15:00Z"" visitStatus=""0"" documentDirection=""0"" publicAccess=""0"" publicAccessStatus=""0"" certifiedBySigning=""0""><referencedExcelDocuments /></Document>"))
-            document.Root.Element("records").Add(New XElement("DocumentContent", New XAttribute("path", "balance-sheet.xlsx"), New XAttribute("extension", "xlsx"), New XAttribute("content", Convert.ToBase64String(content))))
-            document.Root.Element("records").Elements("DocumentVersion").Single(Function(v) v.Attribute("id").Value = "5003").SetAttributeValue("contentPath", "balance-sheet.xlsx")
             document.Save(data)
             server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("TabsTests.server.log"))
 
@@ -188,6 +185,27 @@ Public Class TabsTests
         Finally
             If server IsNot Nothing AndAlso Not server.HasExited Then server.Kill()
             If Not signing.HasExited Then signing.Kill()
+        End Try
+    End Sub
+    <Fact>
+    Public Sub ExternalPublish_ADocumentIsPublishedOnAFileSiteListedAndUnpublished()
+        Dim port = ServerStandIn.FreePort()
+        Dim data = ServerStandIn.CopyData()
+        Dim site = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        AddBalanceSheetContent(data, Text.Encoding.UTF8.GetBytes("Balance sheet 2025"),
+            New XElement("ExternalPublishSite", New XAttribute("externalPublishSiteId", "1"), New XAttribute("name", "Annual reports"), New XAttribute("type", "5"),
+                New XAttribute("targetSiteUrl", site), New XAttribute("graphAPIClientID", ""), New XAttribute("publishAsName", ""), New XAttribute("userName", ""),
+                New XAttribute("password", ""), New XAttribute("position", "1"), New XAttribute("userNames", ""), New XAttribute("userGroups", ""),
+                New XAttribute("publishAsPdf", "3"), New XAttribute("fixedPath", "published")))
+        Dim server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("TabsTests.server.log"), ioMap:=True)
+        Try
+            Dim output = ExplorerTry.RunInOwnProcess(port, "ExternalPublish")
+            Assert.Contains("published: Balance sheet as Balance sheet.xlsx on Annual reports, on the site: Balance sheet 2025", output)
+            Assert.Contains("after unpublishing: 0, on the site: False", output)
+            Assert.DoesNotContain("failed:", output)
+            Assert.Empty(XDocument.Load(data).Root.Element("records").Elements("ExternalPublishedElement"))
+        Finally
+            If Not server.HasExited Then server.Kill()
         End Try
     End Sub
 End Class
@@ -228,6 +246,30 @@ Public Module TabsTry
         Return tree
     End Function
 
+    ''' <summary>The document Balance sheet selected in the explorer grid of its file (the grid has the focus).</summary>
+    Public Sub SelectBalanceSheet(explorer As Form)
+        SelectAnnualAccounts(explorer)
+        Dim grid = Member(explorer, "OUTreeExplorer")
+        OnUi(explorer, Sub()
+                           grid.SelectItem(1002, Global.GartaNia.Fundamentals.Enums.NodeType.Document)
+                           grid.FocusGrid()
+                       End Sub)
+        Threading.Thread.Sleep(1000)
+    End Sub
+
+    ''' <summary>
+    ''' Gives the document Balance sheet in the data its record (as the client's model writes it) and
+    ''' content for its active version.
+    ''' </summary>
+    Public Sub AddBalanceSheetContent(data As String, content As Byte(), ParamArray more As XElement())
+        Dim document = XDocument.Load(data)
+        Dim records = document.Root.Element("records")
+        records.Add(XElement.Parse("<Document id=""1002"" parentId=""101"" parentType=""3"" fileId=""101"" fileStatus=""0"" title=""Balance sheet"" phraseMergeType=""0"" DocumentTypeId=""1"" extension=""xlsx"" created=""2026-11-02 09:15:00Z"" lastEdited=""2026-11-02 09:15:00Z"" lastUsed=""2026-11-02 09:15:00Z"" type=""0"" number="""" published=""0001-01-01 00:00:00Z"" offlineState=""0"" deletedDate=""0001-01-01 00:00:00Z"" properties_LastEdited=""2026-11-02 09:15:00Z"" attachmentCount=""0"" linkType=""0"" disableMerge=""0"" documentUsageType=""0"" checkOutDate=""0001-01-01 00:00:00Z"" isUsedAsLetterMergeSource=""0"" isLetterMergeSourceShortcut=""0"" canViewDocument=""1"" enableArchiving=""0"" automaticDiscardingState=""0"" automaticDiscardedDate=""0001-01-01 00:00:00Z"" deliveryType=""0"" permissionRootRecordId=""0"" permissionRootTableId=""0"" permissionsDisconnected=""0"" identityType=""0"" sqlServerUtcDate=""2026-11-02 09:15:00Z"" visitStatus=""0"" documentDirection=""0"" publicAccess=""0"" publicAccessStatus=""0"" certifiedBySigning=""0""><referencedExcelDocuments /></Document>"),
+                    New XElement("DocumentContent", New XAttribute("path", "balance-sheet.xlsx"), New XAttribute("extension", "xlsx"), New XAttribute("content", Convert.ToBase64String(content))), more)
+        records.Elements("DocumentVersion").Single(Function(v) v.Attribute("id").Value = "5003").SetAttributeValue("contentPath", "balance-sheet.xlsx")
+        document.Save(data)
+    End Sub
+
     ''' <summary>
     ''' A web-service provider signed in as account (in one session) against the stand-in on port, or
     ''' (port 0) in the client's process against the client's server.
@@ -248,13 +290,7 @@ End Module
 ''' </summary>
 Public Module TasksTry
     Public Sub Run(explorer As Form)
-        SelectAnnualAccounts(explorer)
-        Dim grid = Member(explorer, "OUTreeExplorer")
-        OnUi(explorer, Sub()
-                           grid.SelectItem(1002, Global.GartaNia.Fundamentals.Enums.NodeType.Document)
-                           grid.FocusGrid()
-                       End Sub)
-        Threading.Thread.Sleep(1000)
+        SelectBalanceSheet(explorer)
         Console.WriteLine("selected: " & OnUi(explorer, Function() CStr(Member(explorer, "OUItem").ItemName)))
         ' The button of a task type that RefreshTaskTypeButtons makes for AddTaskClick.
         Dim provider = Global.GartaNia.Client.Common.MyApplication.Provider
@@ -543,13 +579,7 @@ End Module
 ''' </summary>
 Public Module SigningTry
     Public Sub Run(explorer As Form)
-        SelectAnnualAccounts(explorer)
-        Dim grid = Member(explorer, "OUTreeExplorer")
-        OnUi(explorer, Sub()
-                           grid.SelectItem(1002, Global.GartaNia.Fundamentals.Enums.NodeType.Document)
-                           grid.FocusGrid()
-                       End Sub)
-        Threading.Thread.Sleep(1000)
+        SelectBalanceSheet(explorer)
         explorer.BeginInvoke(New MethodInvoker(Sub() CType(Member(explorer, "SignelectronicallyButtonItem"), DevComponents.DotNetBar.BaseItem).RaiseClick()))
         Dim host As Form = Nothing
         Dim field = WaitForObjectForm(host)
@@ -559,5 +589,31 @@ Public Module SigningTry
         OnUi(host, Sub() CType(Member(field, "_EmailBox"), TextBox).Text = "anne@havn.example")
         ClickChildButton(field)
         Threading.Thread.Sleep(3000)
+    End Sub
+End Module
+
+''' <summary>
+''' External publishing: demo publishes the document Balance sheet on the file site Annual reports
+''' (the site's publish button), the external publishing tab lists it, and demo unpublishes it marked.
+''' </summary>
+Public Module ExternalPublishTry
+    Public Sub Run(explorer As Form)
+        SelectBalanceSheet(explorer)
+        Dim site = ExternalPublish.ExternalPublishSite.LoadById(Global.GartaNia.Client.Common.MyApplication.Provider, 1)
+        OnUi(explorer, Sub() CallMember(explorer, "ExternalPublishGeneral_Click", New DevComponents.DotNetBar.ButtonItem With {.Tag = site}, EventArgs.Empty))
+        OnUi(explorer, Sub() CType(Member(explorer, "EPButtonItem"), DevComponents.DotNetBar.BaseItem).RaiseClick())
+        Dim list = CType(Member(explorer, "EPElementsExplorer"), Global.GartaNia.Client.UserInterface.Forms.ExternalPublish.ExternalPublishedElementsExplorer)
+        Dim rows = OnUi(explorer, Function()
+                                      list.Reload()
+                                      Return list.Items.ToList()
+                                  End Function)
+        Dim published = rows.Single().Element
+        Dim file = published.Location.Replace("\"c, "/"c)
+        Console.WriteLine("published: {0} as {1} on {2}, on the site: {3}", published.Title, published.PublishName, published.ExternalPublishSiteName, IO.File.ReadAllText(file))
+        OnUi(explorer, Sub()
+                           rows.ForEach(Sub(r) r.Marked = True)
+                           CallMember(explorer, "EPUnpublishMarkedButtonItem_Click", Nothing, EventArgs.Empty)
+                       End Sub)
+        Console.WriteLine("after unpublishing: {0}, on the site: {1}", OnUi(explorer, Function() list.Items.Count), IO.File.Exists(file))
     End Sub
 End Module

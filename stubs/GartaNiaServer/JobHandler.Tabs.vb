@@ -4,6 +4,7 @@
 ' (committees, meetings, agenda items and the documents attached to them), the journal's items and
 ' the items filed under a journal item, the digital post shipments and their messages (sent through
 ' a stand-in of the post service the server hands them to), the envelopes sent for signing, the
+' documents published on an external site (a file site stands in for the site's server), the
 ' letter mailing lists and their entries, and the user information and groups these tabs ask for.
 ' Each answers from the data file in the element form the client's model writes and reads; what the
 ' client saves is stored and loaded back.
@@ -236,6 +237,27 @@ Partial Public Class JobHandler
                 ' Created and running envelopes.
                 Return ListAnswer(_Data.Records("Envelope").Where(Function(e) {"0", "1"}.Contains(Attr(e, "status"))))
 
+            ' ---- external publishing: the sites, and the documents published on them ----
+            Case "ExternalPublish_Sites_LoadAll"
+                Return ListAnswer(_Data.Records("ExternalPublishSite"))
+            Case "ExternalPublishSite_LoadById"
+                Return ObjectAnswer(_Data.FindRecord("ExternalPublishSite", "externalPublishSiteId", P_(p, "id")))
+            Case "ExternalPublishedElement_Publish"
+                Return ObjectAnswer(PublishOnSite(P_(p, "itemId"), P_(p, "itemTableId"), P_(p, "externalPublishSiteId"), FirstObject(P_(p, "externalPublishNode")), user))
+            Case "ExternalPublishedElement_LoadAll", "ExternalPublishedElement_LoadFiltered"
+                Return ListAnswer(_Data.Records("ExternalPublishedElement"))
+            Case "ExternalPublishedElement_LoadByRecordId"
+                Return ListAnswer(_Data.Records("ExternalPublishedElement").Where(Function(e) Attr(e, "recordId") = P_(p, "recordId") AndAlso Attr(e, "tableId") = P_(p, "tableId")))
+            Case "ExternalPublishedElement_Unpublish"
+                ' The file leaves the site, the element the list.
+                Dim element As XElement = _Data.FindRecord("ExternalPublishedElement", "externalPublishedElementId", P_(p, "id"))
+                If element IsNot Nothing Then
+                    IO.File.Delete(Attr(element, "location"))
+                    element.Remove()
+                    _Data.Save()
+                End If
+                Return String.Empty
+
             ' ---- letter mailing lists (the address book's) and their entries ----
             Case "LetterMailingList_Save"
                 Return SaveRecord(FirstObject(P_(p, "letterMailingList")), "LetterMailingList", "letterMailingListId").ToString()
@@ -462,6 +484,36 @@ Partial Public Class JobHandler
             New XAttribute("id", Attr(i, "id")), New XAttribute("name", Attr(i, "displayName")), New XAttribute("alias", Attr(i, "alias")),
             New XAttribute("parent", parentId), New XAttribute("parentNodeType", If(parentId = "0", NODETYPE_JOURNAL_TOP, NODETYPE_JOURNAL_ITEM)),
             New XAttribute("nodeType", NODETYPE_JOURNAL_ITEM), New XAttribute("hasChildren", If(items.Any(Function(c) Attr(c, "parentId") = Attr(i, "id")), "1", "0")))).ToList()
+    End Function
+
+#End Region
+
+#Region " External publishing: the publishing site "
+
+    ''' <summary>
+    ''' The publishing site (a server of its own in production) as the application server uses it,
+    ''' here a file site: the document's current content is written as "title.extension" into the
+    ''' folder the node names, and the published element records where it went and who published it.
+    ''' </summary>
+    Private Function PublishOnSite(ByVal itemId As String, ByVal tableId As String, ByVal siteId As String, ByVal node As XElement, ByVal user As XElement) As XElement
+        Dim site As XElement = _Data.FindRecord("ExternalPublishSite", "externalPublishSiteId", siteId)
+        Dim document As XElement = _Data.Nodes.FirstOrDefault(Function(n) Attr(n, "id") = itemId AndAlso Attr(n, "nodeType") = NODETYPE_DOCUMENT.ToString())
+        If site Is Nothing OrElse document Is Nothing Then Return Nothing
+        Dim content As XElement = ReadPackage(New XElement("DocumentContent", New XAttribute("documentId", itemId), New XAttribute("versionId", "0")))
+        IO.Directory.CreateDirectory(Attr(node, "path"))
+        Dim location As String = IO.Path.Combine(Attr(node, "path"), Attr(document, "name") & "." & Attr(document, "extension"))
+        IO.File.WriteAllBytes(location, Convert.FromBase64String(Attr(content, "content")))
+        Dim now As String = DateTime.UtcNow.ToString("u")
+        Dim element As New XElement("ExternalPublishedElement", New XAttribute("recordId", itemId), New XAttribute("tableId", tableId),
+            New XAttribute("externalPublishSiteId", siteId), New XAttribute("externalPublishSiteName", Attr(site, "name")), New XAttribute("remoteRecordId", "0"),
+            New XAttribute("remoteParentId", "0"), New XAttribute("externalPublishNode", Attr(node, "path")), New XAttribute("destinationGuid", Guid.NewGuid().ToString()),
+            New XAttribute("remoteParentName", Attr(node, "name")), New XAttribute("publishDate", now), New XAttribute("publishVersion", Attr(document, "majorVersion")),
+            New XAttribute("publishName", IO.Path.GetFileName(location)), New XAttribute("publishedBy", Attr(user, "userId")), New XAttribute("publishedByName", Attr(user, "userName")),
+            New XAttribute("lastEdited", now), New XAttribute("lastEditedBy", Attr(user, "userId")), New XAttribute("lastEditedBy_DisplayName", Attr(user, "userName")),
+            New XAttribute("majorVersion", Attr(document, "majorVersion")), New XAttribute("title", Attr(document, "name")), New XAttribute("extension", Attr(document, "extension")),
+            New XAttribute("location", location))
+        SaveRecord(element, "ExternalPublishedElement", "externalPublishedElementId")
+        Return element
     End Function
 
 #End Region

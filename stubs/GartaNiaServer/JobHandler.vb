@@ -226,7 +226,9 @@ Partial Public Class JobHandler
                  "LetterMailingList_Save", "LetterMailingList_LoadById", "LetterMailingList_CheckName", "LetterMailingList_Delete",
                  "LoadLetterMailingListEntryByLetterMailingListId", "LoadLetterMailingListEntryById", "DeleteLetterMailingListEntry",
                  "LoadShipmentById", "LoadMessageById", "RetryShipmentMessages", "RetryMessage",
-                 "Taxonomy_Save", "Taxonomy_LoadById", "Taxonomy_CheckName", "Taxonomy_Delete", "Envelope_Save", "Envelope_LoadById", "Envelope_LoadActive"
+                 "Taxonomy_Save", "Taxonomy_LoadById", "Taxonomy_CheckName", "Taxonomy_Delete", "Envelope_Save", "Envelope_LoadById", "Envelope_LoadActive",
+                 "ExternalPublish_Sites_LoadAll", "ExternalPublishSite_LoadById", "ExternalPublishedElement_Publish", "ExternalPublishedElement_LoadAll",
+                 "ExternalPublishedElement_LoadFiltered", "ExternalPublishedElement_LoadByRecordId", "ExternalPublishedElement_Unpublish"
                 Return RunTabsJob(name, p, caller)
             ' ---- the administration windows: users, units, types, currencies, labels, menus, logs ... (JobHandler.Administration.vb) ----
             Case "User_Save", "OrganizationalUnitLoadLevel", "OrganizationalUnitSave", "DocumentType_Save", "Currency_Command_LoadAll", "Currency_Command_Save",
