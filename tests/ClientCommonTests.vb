@@ -37,20 +37,18 @@ Public Class ClientCommonTests
     End Sub
 
     <Fact>
-    Public Sub ComposesTheTwoPdfAttachmentsOfAnOutlookMailIntoOnePdf()
+    Public Sub ComposesAWordAndAPdfAttachmentOfAnOutlookMailIntoOnePdfBehindTheAsposeCheck()
         Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString())
         IO.Directory.CreateDirectory(folder)
         Dim mail = CType(New Microsoft.Office.Interop.Outlook.Application().CreateItem(Microsoft.Office.Interop.Outlook.OlItemType.olMailItem), Microsoft.Office.Interop.Outlook.MailItem)
-        For Each pageCount In {1, 2}
-            Dim file = IO.Path.Combine(folder, "Part" & pageCount & ".pdf")
-            Using pdf As New PdfSharp.Pdf.PdfDocument()
-                For i = 1 To pageCount
-                    pdf.AddPage()
-                Next
-                pdf.Save(file)
-            End Using
-            mail.Attachments.Add(file)
-        Next
+        OfficeFilesTests.WriteDocx(IO.Path.Combine(folder, "Letter.docx"), New DocumentFormat.OpenXml.Wordprocessing.Body(New DocumentFormat.OpenXml.Wordprocessing.Paragraph(New DocumentFormat.OpenXml.Wordprocessing.Run(New DocumentFormat.OpenXml.Wordprocessing.Text("Dear Bob")))))
+        mail.Attachments.Add(IO.Path.Combine(folder, "Letter.docx"))
+        Using pdf As New PdfSharp.Pdf.PdfDocument()
+            pdf.AddPage()
+            pdf.AddPage()
+            pdf.Save(IO.Path.Combine(folder, "Part.pdf"))
+        End Using
+        mail.Attachments.Add(IO.Path.Combine(folder, "Part.pdf"))
         Dim compose As New GartaNia.Client.Common.ComposePdf.ComposePdfOutlookObject()
         For i = 1 To 2
             Dim outlookAttachment = mail.Attachments(i)
@@ -59,16 +57,19 @@ Public Class ClientCommonTests
             compose.AttachmentItems.Add(New GartaNia.Client.Common.ComposePdf.ComposePdfOutlookAttachmentItem(attachment))
         Next
         Dim output = compose.CreateOutputItem("Both", compose.Id, False, Nothing)
-        For Each item In compose.AttachmentItems
-            For page = 0 To item.GetPageCount() - 1
-                output.Pages.Add(New GartaNia.Client.ComposePdf.ComposePdfOutputPage(item, page))
-            Next
-        Next
         Dim target = IO.Path.Combine(folder, "Both.pdf")
-        output.GeneratePdf(target)
-        Using result = PdfSharp.Pdf.IO.PdfReader.Open(target, PdfSharp.Pdf.IO.PdfDocumentOpenMode.InformationOnly)
-            Assert.Equal(3, result.PageCount)
-        End Using
+        OfficeFilesTests.BehindTheAsposeCheck(
+            Sub()
+                For Each item In compose.AttachmentItems
+                    For page = 0 To item.GetPageCount() - 1
+                        output.Pages.Add(New GartaNia.Client.ComposePdf.ComposePdfOutputPage(item, page))
+                    Next
+                Next
+                output.GeneratePdf(target)
+            End Sub)
+        Dim pages = OfficeFilesTests.PdfPages(target)
+        Assert.Equal(3, pages.Count)
+        Assert.Contains("Dear Bob", pages(0))
     End Sub
 
 End Class

@@ -25,6 +25,21 @@ Public Class LibrariesTests
         Assert.False(converter.ConvertToTiff(unknown, TempFile(".tiff")))
     End Sub
 
+    ''' <summary>019 behind its Aspose check (CheckLicense): a Word file becomes A4 pages at 300 dpi.</summary>
+    <Fact>
+    Public Sub TiffIsMadeFromAWordFileBehindTheAsposeCheck()
+        Dim docx = TempFile(".docx"), tiff = TempFile(".tiff")
+        OfficeFilesTests.WriteDocx(docx, New DocumentFormat.OpenXml.Wordprocessing.Body(New DocumentFormat.OpenXml.Wordprocessing.Paragraph(New DocumentFormat.OpenXml.Wordprocessing.Run(New DocumentFormat.OpenXml.Wordprocessing.Text("Minutes")))))
+        Dim converter As New TiffCreationFunctions.ToTiffConverter(Nothing)
+        OfficeFilesTests.BehindTheAsposeCheck(Sub()
+                                                  converter.CheckLicense()
+                                                  Assert.True(converter.ConvertToTiff(docx, tiff))
+                                              End Sub)
+        Using result = Image.FromFile(tiff)
+            Assert.Equal(New Size(2479, 3508), result.Size)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub DnoLinkDescribesTheItemToOpen()
         Dim link = Gartania.EmailHelperFunctions.DnoLink.CreateDno(CInt(GartaNia.Fundamentals.Enums.TableId.Document), "D-1", GartaNia.Fundamentals.Enums.TypeDNOShortcutAction.Locate, 5)

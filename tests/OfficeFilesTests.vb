@@ -2,24 +2,54 @@ Imports System.IO
 Imports DocumentFormat.OpenXml.Packaging
 Imports DocumentFormat.OpenXml.Wordprocessing
 
-' Office files: the Word merge (037), the PDF conversion (026) and the Word reports (039).
+' Office files: the Word merge (037), and behind the Aspose licence check the PDF conversion (026),
+' the reports (039) and the document, mail and PDF functions (002). A job begins behind the check as
+' ../shared/try/README.md tells: the test puts the Aspose stand-in into the state a valid licence
+' file leaves (Aspose.LicenseState.Licensed), then the project's own code runs on.
 Public Class OfficeFilesTests
 
-    Private Shared Function TempFile(extension As String) As String
+    Friend Shared Function TempFile(extension As String) As String
         Return Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & extension)
     End Function
 
-    Private Shared Sub WriteDocx(fileName As String, body As Body)
+    ''' <summary>Runs a job with the Aspose libraries licensed, as a valid licence file leaves them.</summary>
+    Friend Shared Sub BehindTheAsposeCheck(job As Action)
+        Aspose.LicenseState.Licensed = True
+        Try
+            job()
+        Finally
+            Aspose.LicenseState.Licensed = False
+        End Try
+    End Sub
+
+    ''' <summary>The text of each page of a PDF file, read back through PdfPig.</summary>
+    Friend Shared Function PdfPages(pdfPath As String) As List(Of String)
+        Using pdf = UglyToad.PdfPig.PdfDocument.Open(pdfPath)
+            Return pdf.GetPages().Select(Function(p) p.Text).ToList()
+        End Using
+    End Function
+
+    Friend Shared Sub WriteDocx(fileName As String, body As Body)
         Using wordDoc = WordprocessingDocument.Create(fileName, DocumentFormat.OpenXml.WordprocessingDocumentType.Document)
             wordDoc.AddMainDocumentPart().Document = New Document(body)
             wordDoc.MainDocumentPart.Document.Save()
         End Using
     End Sub
 
+    Private Shared Function MergeField(name As String) As Paragraph
+        Return New Paragraph(New SimpleField(New Run(New Text("«" & name & "»"))) With {.Instruction = " MERGEFIELD " & name & " \* MERGEFORMAT "})
+    End Function
+
+    Private Shared Function DocxText(fileName As String) As String
+        Using wordDoc = WordprocessingDocument.Open(fileName, False)
+            Return wordDoc.MainDocumentPart.Document.Body.InnerText
+        End Using
+    End Function
+
     <Fact>
     Public Sub MergeFieldInADocxTakesItsValue()
         Dim docxPath = TempFile(".docx")
-        WriteDocx(docxPath, New Body(New Paragraph(New SimpleField(New Run(New Text("«Name»"))) With {.Instruction = " MERGEFIELD Name \* MERGEFORMAT "})))
+        WriteDocx(docxPath, New Body(MergeField("Name")))
         Dim docx As New GartaNia.Office2007merge.DocxDocument(docxPath, New GartaNia.Fundamentals.OpenXmlPropertySet With {
             .PerformMerge = True, .MergeNames = {"Name"}, .MergeValues = {"Anna"},
             .MergeValueTypes = {GartaNia.Fundamentals.Enums.MergeValueType.Text_Plain}})
@@ -30,25 +60,88 @@ Public Class OfficeFilesTests
         End Using
     End Sub
 
+    ''' <summary>
+    ''' 026: Word, Excel, mail, picture and PDF files become PDFs (a PDF is its own); each PDF has
+    ''' the pages and text of its source.
+    ''' </summary>
     <Fact>
-    Public Sub DocxConversionToPdfIsRefusedWithoutTheAsposeLicence()
-        Assert.Equal(Path.Combine("/tmp/in", "a.pdf"), Document2PDFConvertor.PdfConvertor.GetPdfDocumentPath(Path.Combine("/tmp/in", "a.docx")))
-        Dim docxPath = TempFile(".docx")
-        WriteDocx(docxPath, New Body(New Paragraph(New Run(New Text("Hello")))))
-        ' The licence file is refused (not found), which the conversion takes as a failed IO step.
-        Assert.Equal(String.Empty, Document2PDFConvertor.PdfConvertor.GetPdfDocument(docxPath))
-        Assert.False(File.Exists(Document2PDFConvertor.PdfConvertor.GetPdfDocumentPath(docxPath)))
+    Public Sub GetPdfDocument_ConvertsWordExcelMailAndPictureFilesBehindTheCheck()
+        Dim docx = TempFile(".docx"), xlsx = TempFile(".xlsx"), eml = TempFile(".eml"), png = TempFile(".png")
+        WriteDocx(docx, New Body(New Paragraph(New Run(New Text("Minutes of the board")))))
+        Dim workbook As New Aspose.Cells.Workbook()
+        workbook.Worksheets(0).Cells(0, 0).PutValue("Budget 2027")
+        workbook.Save(xlsx, Aspose.Cells.SaveFormat.Xlsx)
+        File.WriteAllText(eml, "From: Anna <anna@example.dk>" & vbCrLf & "To: Bob <bob@example.dk>" & vbCrLf & "Subject: Offer" & vbCrLf &
+                          "Date: Mon, 14 Dec 2026 10:00:00 +0100" & vbCrLf & vbCrLf & "Please find the offer." & vbCrLf)
+        Using picture As New System.Drawing.Bitmap(300, 200)
+            picture.Save(png, System.Drawing.Imaging.ImageFormat.Png)
+        End Using
+        ' Mails are dated in Windows' "W. Europe Standard Time"; this host's zone files name it Europe/Berlin.
+        Dim zones = Directory.CreateDirectory(TempFile("")).FullName
+        File.Copy("/usr/share/zoneinfo/Europe/Berlin", Path.Combine(zones, "W. Europe Standard Time"))
+        Environment.SetEnvironmentVariable("TZDIR", zones)
+        BehindTheAsposeCheck(
+            Sub()
+                Dim convert = Function(f As String) Document2PDFConvertor.PdfConvertor.GetPdfDocument(f)
+                Assert.Contains("Minutes of the board", PdfPages(convert(docx)).Single())
+                Assert.Contains("Budget 2027", PdfPages(convert(xlsx)).Single())
+                Dim mail = String.Join(" ", PdfPages(Document2PDFConvertor.PdfConvertor.GetPdfDocument(eml, True)))
+                Assert.Matches("Subject:\s+Offer", mail)
+                Assert.Contains("Please find the offer.", mail)
+                Dim picturePdf = convert(png)
+                Using pdf = UglyToad.PdfPig.PdfDocument.Open(picturePdf)
+                    Assert.Single(pdf.GetPage(1).GetImages())
+                    Assert.Equal(1, pdf.NumberOfPages)
+                End Using
+                Assert.Equal(picturePdf, convert(picturePdf))
+            End Sub)
+        Environment.SetEnvironmentVariable("TZDIR", Nothing)
     End Sub
 
+    ''' <summary>039's reports refuse where the Aspose licence refuses: nothing is written.</summary>
     <Fact>
     Public Sub PictureFolderReportStopsAtTheAsposeLicence()
         Dim template = TempFile(".docx"), output = TempFile(".docx")
-        WriteDocx(template, New Body(New Paragraph(New Run(New Text("Report")))))
-        Dim fileReport As New ReportBase.ReportGenerator({"Project"}, {"P-1"}, New List(Of GartaNia.Fundamentals.Model.ReportGenerator.DocumentInformation), ReportBase.ReportGenerator.ReportType.FileReport)
-        Assert.Throws(Of Exception)(Sub() fileReport.ExecuteMerge(template, output, Nothing))
+        WriteDocx(template, New Body(MergeField("Project")))
         Dim folderReport As New ReportBase.ReportGenerator({"Project"}, {"P-1"}, New List(Of GartaNia.Fundamentals.Model.ReportGenerator.DocumentInformation), ReportBase.ReportGenerator.ReportType.PictureFolderReport)
         Assert.Throws(Of FileNotFoundException)(Sub() folderReport.ExecuteMerge(template, output, Nothing))
         Assert.False(File.Exists(output))
+    End Sub
+
+    ''' <summary>
+    ''' 039: the picture-folder report fills the project's fields and repeats its PictureTable region
+    ''' per picture; the file report repeats a region per folder; each only for its own report type.
+    ''' </summary>
+    <Fact>
+    Public Sub PictureFolderAndFileReportsMergeTheirValuesBehindTheCheck()
+        Dim info = Function(title As String) New GartaNia.Fundamentals.Model.ReportGenerator.DocumentInformation With {.DocumentFieldNames = {"Title"}, .DocumentFieldValues = {title}}
+        Dim region = Function(name As String) {MergeField("TableStart:" & name), MergeField("Title"), MergeField("TableEnd:" & name)}
+        Dim pictureTemplate = TempFile(".docx"), fileTemplate = TempFile(".docx"), output = TempFile(".docx")
+        WriteDocx(pictureTemplate, New Body(region("PictureTable").Concat({MergeField("Project")})))
+        WriteDocx(fileTemplate, New Body(region("FolderName_Photos").Concat(region("FolderName_Plans"))))
+        Dim pictureReport As New ReportBase.ReportGenerator({"Project"}, {"P-1"}, New List(Of GartaNia.Fundamentals.Model.ReportGenerator.DocumentInformation) From {info("Roof"), info("Door")}, ReportBase.ReportGenerator.ReportType.PictureFolderReport)
+        Dim fileReport As New ReportBase.ReportGenerator({"Project"}, {"P-1"}, Nothing, ReportBase.ReportGenerator.ReportType.FileReport)
+        BehindTheAsposeCheck(
+            Sub()
+                pictureReport.ExecuteMerge(pictureTemplate, output, Nothing)
+                Assert.Equal("RoofDoorP-1", DocxText(output))
+                fileReport.ExecuteMerge(fileTemplate, output, Nothing, New List(Of String) From {"Photos", "Plans"},
+                                        New List(Of List(Of GartaNia.Fundamentals.Model.ReportGenerator.DocumentInformation)) From {New List(Of GartaNia.Fundamentals.Model.ReportGenerator.DocumentInformation) From {info("Roof")}, New List(Of GartaNia.Fundamentals.Model.ReportGenerator.DocumentInformation) From {info("Plan A"), info("Plan B")}})
+                Assert.Equal("RoofPlan APlan B", DocxText(output))
+                Assert.Throws(Of Exception)(Sub() fileReport.ExecuteMerge(pictureTemplate, output, Nothing))
+            End Sub)
+    End Sub
+
+    ''' <summary>039: the Excel report writes a list view's column titles and rows into a workbook.</summary>
+    <Fact>
+    Public Sub ExcelReportWritesTheListViewBehindTheCheck()
+        Dim view As New Windows.Forms.ListView()
+        view.Columns.Add("Name", 200)
+        view.Columns.Add("Status", 100)
+        view.Items.Add(New Windows.Forms.ListViewItem({"Offer.docx", "Archived"}))
+        BehindTheAsposeCheck(Sub() Call New ReportBase.ExcelReport(view).GenerateExcelReport())
+        Dim cells = New Aspose.Cells.Workbook(Path.Combine(Path.GetTempPath(), "GartaNia report.xlsx")).Worksheets(0).Cells
+        Assert.Equal({"Name", "Status", "Offer.docx", "Archived"}, {cells(0, 0), cells(0, 1), cells(1, 0), cells(1, 1)}.Select(Function(c) c.StringValue))
     End Sub
 
 End Class

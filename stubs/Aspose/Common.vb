@@ -5,9 +5,19 @@
 
 Namespace Aspose
 
+    ''' <summary>
+    ''' The state a valid licence file leaves every library of this stand-in in. No licence file
+    ''' brings it about and the product never sets it: only a test or a try does, to begin behind
+    ''' the product's SetLicense calls. Unset, each License class refuses.
+    ''' </summary>
+    Public NotInheritable Class LicenseState
+        Public Shared Property Licensed As Boolean
+    End Class
+
     ''' <summary>Licence check shared by the per-product License classes. No key is made and none passes.</summary>
     Friend Module LicenseCheck
         Friend Sub Refuse(product As String, licenseName As String)
+            If LicenseState.Licensed Then Return
             If String.IsNullOrEmpty(licenseName) Then
                 Throw New ArgumentException("No licence file name was given.", NameOf(licenseName))
             End If
