@@ -4,12 +4,31 @@ Imports GartaNia.Fundamentals.Model
 ' 003 GartaNiaClientCommon: the archiving report that follows an e-mail import.
 Public Class ClientCommonTests
 
+    ''' <summary>
+    ''' The archiving report lists its items behind the Aspose check, printed by the logged-in user
+    ''' (the client's provider, against the server stand-in); with no items it writes nothing.
+    ''' </summary>
     <Fact>
-    Public Sub ArchivingReportNeedsItemsAndStopsAtThePdfLicence()
+    Public Sub ArchivingReportNeedsItemsAndListsThemBehindTheAsposeCheck()
         Dim folder = IO.Path.GetTempPath()
         Assert.Equal("", New EmailArchivingReport(New GartaNiaObjectList(Of EmailArchivingItemProxy)).Generate(folder, Nothing, True))
-        Dim items As New GartaNiaObjectList(Of EmailArchivingItemProxy) From {New EmailArchivingItemProxy With {.MailDisplayText = "Offer", .ErrorText = ""}}
-        Assert.Throws(Of IO.FileNotFoundException)(Function() New EmailArchivingReport(items).Generate(folder, Nothing, True))
+        Dim items As New GartaNiaObjectList(Of EmailArchivingItemProxy) From {New EmailArchivingItemProxy With {.MailDisplayText = "Offer", .ErrorText = "Locked"}}
+        Dim port = ServerStandIn.FreePort()
+        Dim server = ServerStandIn.Start(port, ServerStandIn.CopyData())
+        Try
+            Global.GartaNia.ApplicationContext.CreateWebServerApplicationContext("http://127.0.0.1:" & port, "http://127.0.0.1:" & port)
+            Dim provider = Providers.WebService.Provider.Create(Session.WebServiceSession.Create())
+            Users.User.LoadByPassword(provider, "demo", "demo", "")
+            GartaNia.Client.Common.MyApplication.Provider = provider
+            OfficeFilesTests.BehindTheAsposeCheck(
+                Sub()
+                    Dim text = String.Join(" ", OfficeFilesTests.PdfPages(New EmailArchivingReport(items).Generate(folder, Nothing, True)))
+                    Assert.Contains("Offer", text)
+                    Assert.Contains("Locked", text)
+                End Sub)
+        Finally
+            server.Kill()
+        End Try
     End Sub
 
     <Fact>

@@ -354,6 +354,7 @@ Namespace Aspose.Pdf
         End Function
 
         Friend Function FontOf(state As Text.TextState) As PxD.XFont
+            PlainRender.EnsureFonts()
             Dim style = PxD.XFontStyleEx.Regular
             If (state.FontStyle And Text.FontStyles.Bold) <> 0 Then style = style Or PxD.XFontStyleEx.Bold
             If (state.FontStyle And Text.FontStyles.Italic) <> 0 Then style = style Or PxD.XFontStyleEx.Italic
