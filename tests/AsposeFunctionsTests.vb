@@ -69,6 +69,27 @@ Public Class AsposeFunctionsTests
     End Sub
 
     ''' <summary>
+    ''' A PDF's pages are grouped by the personal id (CPR) on them: a page without one joins the
+    ''' previous page's group, an id that comes back after another's pages starts a group "#2".
+    ''' </summary>
+    <Fact>
+    Public Sub PdfPagesAreGroupedByThePersonalIdOnThem()
+        Dim file = OfficeFilesTests.TempFile(".pdf")
+        Using pdf As New Aspose.Pdf.Document()
+            For Each line In {"Citizen 010203-1234", "Appendix", "Citizen 050607 - 8901", "Citizen 010203-1234"}
+                pdf.Pages.Add().Paragraphs.Add(New Aspose.Pdf.Text.TextFragment(line))
+            Next
+            pdf.Save(file)
+        End Using
+        OfficeFilesTests.BehindTheAsposeCheck(
+            Sub()
+                Dim groups = Gartania.AsposeFunctions.Distribution.SplitPagesByCPR(file)
+                Assert.Equal({"0102031234", "0506078901", "0102031234#2"}, groups.Keys)
+                Assert.Equal({"1 2", "3", "4"}, groups.Values.Select(Function(pages) String.Join(" ", pages)))
+            End Sub)
+    End Sub
+
+    ''' <summary>
     ''' A Word document's page becomes a preview and a thumbnail, read from and saved to the
     ''' document store (a loopback server here) under names of the document, version and page.
     ''' </summary>
