@@ -1,5 +1,5 @@
-' Stand-in for the parts every paid Aspose.* library shares: the licence check (which here always
-' refuses, as a licence class does when its licence file is absent or not valid) and a plain page
+' Stand-in for the parts every paid Aspose.* library shares: the licence check (which refuses every
+' licence file, as a licence class does when its file is absent or not valid) and a plain page
 ' renderer. The renderer lays text lines out on A4 pages and hands the real drawing on to PDFsharp
 ' (PDF files) and System.Drawing (JPEG/PNG/TIFF pages). It is no layout-exact renderer.
 
@@ -14,7 +14,10 @@ Namespace Aspose
         Public Shared Property Licensed As Boolean
     End Class
 
-    ''' <summary>Licence check shared by the per-product License classes. No key is made and none passes.</summary>
+    ''' <summary>
+    ''' Licence check shared by the per-product License classes. No key is made and no file passes;
+    ''' only libraries a test or a try put in the licensed state (LicenseState) have nothing to check.
+    ''' </summary>
     Friend Module LicenseCheck
         Friend Sub Refuse(product As String, licenseName As String)
             If LicenseState.Licensed Then Return
