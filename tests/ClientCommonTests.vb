@@ -15,6 +15,8 @@ Public Class ClientCommonTests
         Dim items As New GartaNiaObjectList(Of EmailArchivingItemProxy) From {New EmailArchivingItemProxy With {.MailDisplayText = "Offer", .ErrorText = "Locked"}}
         Dim port = ServerStandIn.FreePort()
         Dim server = ServerStandIn.Start(port, ServerStandIn.CopyData())
+        Dim contexts = {Global.GartaNia.ApplicationContext.CurrentWebServer, Global.GartaNia.ApplicationContext.CurrentCustomWebServer}
+        Dim clientProvider = GartaNia.Client.Common.MyApplication.Provider
         Try
             Global.GartaNia.ApplicationContext.CreateWebServerApplicationContext("http://127.0.0.1:" & port, "http://127.0.0.1:" & port)
             Dim provider = Providers.WebService.Provider.Create(Session.WebServiceSession.Create())
@@ -27,6 +29,9 @@ Public Class ClientCommonTests
                     Assert.Contains("Locked", text)
                 End Sub)
         Finally
+            Global.GartaNia.ApplicationContext.CurrentWebServer = contexts(0)
+            Global.GartaNia.ApplicationContext.CurrentCustomWebServer = contexts(1)
+            GartaNia.Client.Common.MyApplication.Provider = clientProvider
             server.Kill()
         End Try
     End Sub
