@@ -26,6 +26,8 @@ Public Class ControlsTests
             form.Show() : Application.DoEvents()
             editor.QueryText = "SELECT * FROM Orders WHERE Total > [Workflow.Amount]"
             Dim text As RichTextBox = editor.Controls.OfType(Of ICSharpCode.TextEditor.TextEditorControl)().First().ActiveTextAreaControl.TextArea
+            ' A fixed-width font: the coloured (bold) runs stand where the plain ones leave off.
+            Assert.Equal(TextRenderer.MeasureText("iiiii", text.Font).Width, TextRenderer.MeasureText("WHERE", text.Font).Width)
             text.Select(0, 6)
             Assert.Equal("Blue", text.SelectionColor.Name)
             text.Select(text.Text.IndexOf("[Workflow.Amount]"), 17)
@@ -37,17 +39,21 @@ Public Class ControlsTests
     End Sub
 
     <Fact>
-    Public Sub NumberFormatDialogKeepsPatternAndCurrencyPlace()
+    Public Sub NumberFormatDialogTakesTheDecimalPlacesAndKeepsTheCurrencyPlace()
         Dim suffix = GartaNia.Fundamentals.Model.Designer.Double.TypeShowCurrencyCode.Suffix
         Using dialog As New GartaNia.PropertyGridEx.NumberEditorDialog(True, "#,###.00", True, "DKK", suffix)
-            Dim timer As New Timer With {.Interval = 300}
+            Dim timer As New Timer With {.Interval = 300}, boxWidth = 0
             AddHandler timer.Tick, Sub()
                                        timer.Stop()
+                                       Dim decimals = CType(dialog.Controls.Find("DecimalPlacesNumericUpDown", True)(0), NumericUpDown)
+                                       boxWidth = decimals.Width
+                                       decimals.UpButton()
                                        CType(dialog.Controls.Find("OKButtonX", True)(0), Button).PerformClick()
                                    End Sub
             timer.Start()
             Assert.Equal(DialogResult.OK, dialog.ShowDialog())
-            Assert.Equal("#,###.00", dialog.Pattern)
+            Assert.Equal(39, boxWidth)
+            Assert.Equal("#,###.000", dialog.Pattern)
             Assert.Equal(suffix, dialog.WhereShowCurrencyCode)
         End Using
     End Sub
@@ -77,12 +83,34 @@ Public Class ControlsTests
     End Sub
 
     <Fact>
-    Public Sub DebugFormStopsWatching()
-        Using form As New WSDebugger.UserInterface.Forms.DebugForm()
-            form.Show() : Application.DoEvents()
-            form.UpdateWatcherState(False)
-            Assert.False(form.GetWatcherState())
-        End Using
+    Public Sub DebugFormListsTheTracesTheProviderSendsInDebugMode()
+        Dim port = ServerStandIn.FreePort()
+        Dim server = ServerStandIn.Start(port, ServerStandIn.CopyData())
+        Dim url = "http://127.0.0.1:" & port
+        GartaNia.ApplicationContext.CreateWebServerApplicationContext(url, url)
+        Dim provider = GartaNia.Fundamentals.Model.Providers.WebService.Provider.Create(GartaNia.Fundamentals.Model.Session.WebServiceSession.Create())
+        Try
+            Using form As New WSDebugger.UserInterface.Forms.DebugForm()
+                form.Show() : Application.DoEvents()
+                GartaNia.Fundamentals.Model.Providers.WebService.Provider.DebugMessageProvider = New GartaNia.Client.ClientServices.MsmqDebugMessageProvider()
+                GartaNia.Fundamentals.Model.Providers.WebService.Provider.DebugMode = True
+                GartaNia.Fundamentals.Model.Users.User.LoadByPassword(provider, "demo", "demo", "")
+                GartaNia.Fundamentals.Model.Users.User.LoadByPassword(provider, "second", "second", "")
+                Dim list = CType(form.Controls.Find("MessageListBox", True)(0), ListView)
+                Dim until = Now.AddSeconds(10)
+                While list.Items.Count < 2 AndAlso Now < until
+                    Application.DoEvents() : Threading.Thread.Sleep(50)
+                End While
+                Dim rows = list.Items.Cast(Of ListViewItem)().Select(Function(i) String.Join("|", i.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(s) s.Text))).ToList()
+                Assert.Equal(2, rows.Count)
+                Assert.All(rows, Sub(row) Assert.StartsWith("User_LoadByAccountAndDomainAndPassword|", row))
+                Assert.Contains("second", rows(1))
+            End Using
+        Finally
+            GartaNia.Fundamentals.Model.Providers.WebService.Provider.DebugMode = False
+            GartaNia.Fundamentals.Model.Providers.WebService.Provider.DebugMessageProvider = Nothing
+            server.Kill()
+        End Try
     End Sub
 
     <Fact>

@@ -242,7 +242,7 @@ Namespace ActionModel
     End Class
 
     ''' <summary>The user group jobs.</summary>
-    Public Class GroupAction
+    Partial Public Class GroupAction
         Inherits ActionBase
     End Class
 
