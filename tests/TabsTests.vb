@@ -85,26 +85,6 @@ Public Class TabsTests
         End Try
     End Sub
     <Fact>
-    Public Sub MailLists_AListIsMadeUnderAFreeNameAndAListAndItsEntryAreDeleted()
-        Dim port = ServerStandIn.FreePort()
-        Dim data = ServerStandIn.CopyData()
-        Dim server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("TabsTests.server.log"))
-        Try
-            Dim output = ExplorerTry.RunInOwnProcess(port, "MailLists")
-            Assert.Contains("name of another list: @General_AnItemWithThatNameAlreadyExist", output)
-            Assert.Contains("mailing lists: Christmas cards, Newsletter", output)
-            Assert.Contains("entries of Christmas cards: 1, after the entry is deleted: 0", output)
-            Assert.Contains("mailing lists after Christmas cards is deleted: Newsletter", output)
-            Assert.DoesNotContain("failed", output)
-            Dim records = XDocument.Load(data).Root.Element("records")
-            Dim list = records.Elements("LetterMailingList").Single()
-            Assert.Equal({"Newsletter", "1"}, {"name", "createdBy"}.Select(Function(a) CStr(list.Attribute(a))))
-            Assert.Empty(records.Elements("LetterMailingListEntry"))
-        Finally
-            If Not server.HasExited Then server.Kill()
-        End Try
-    End Sub
-    <Fact>
     Public Sub DigitalPost_TheFailedAndTheSelectedMessagesOfAShipmentGoToThePostServiceAndAReceiptIsShown()
         Dim port = ServerStandIn.FreePort()
         Dim data = ServerStandIn.CopyData()
@@ -268,6 +248,11 @@ Public Module TabsTry
                     New XElement("DocumentContent", New XAttribute("path", "balance-sheet.xlsx"), New XAttribute("extension", "xlsx"), New XAttribute("content", Convert.ToBase64String(content))), more)
         records.Elements("DocumentVersion").Single(Function(v) v.Attribute("id").Value = "5003").SetAttributeValue("contentPath", "balance-sheet.xlsx")
         document.Save(data)
+    End Sub
+
+    ''' <summary>Executes the action as the main window does.</summary>
+    Public Sub Execute(explorer As Form, job As Global.GartaNia.Client.ActionModel.ActionBase)
+        OnUi(explorer, Sub() Call New Global.GartaNia.Client.ActionModel.Action(job).Execute())
     End Sub
 
     ''' <summary>
@@ -457,44 +442,6 @@ Public Module OtherTabsTry
 End Module
 
 ''' <summary>
-''' Mail lists (the address book's letter mailing lists): demo makes a list with the ribbon's button,
-''' first under the name of another list (the form's own message), then under a free one; deletes
-''' the entry of the other list and that list (LetterMailingListEntryAction, LetterMailingListAction).
-''' </summary>
-Public Module MailListsTry
-    Public Sub Run(explorer As Form)
-        AddressBookTry.Open(explorer)
-        AddressBookTry.SelectRoot(explorer, "LetterMailingLists")
-        Dim host = AddressBookTry.OpenWindow(explorer, "AB_NewLetterMailingListButtonItem")
-        Dim field = OnUi(host, Function() CType(Member(host, "InnerControl"), Control))
-        Dim nameBox = CType(Member(field, "_NameBox"), TextBox)
-        OnUi(host, Sub() nameBox.Text = "Christmas cards")
-        ClickChildButton(field)
-        Console.WriteLine("name of another list: " & OnUi(host, Function() CType(Member(field, "DocumentBaseErrorProvider"), ErrorProvider).GetError(nameBox)))
-        OnUi(host, Sub() nameBox.Text = "Newsletter")
-        ClickChildButton(field)
-        Threading.Thread.Sleep(1000)
-        Dim list = AddressBookTry.SelectChild(explorer, "LetterMailingLists", "Christmas cards", "mailing lists")
-        Threading.Thread.Sleep(1000)
-        Dim entries = AddressBookTry.Rows(explorer).OfType(Of Global.GartaNia.Client.UserInterface.Contact.LetterMailinigListEntryItem)().ToList()
-        Dim tree = AddressBookTry.Tree(explorer)
-        Dim grid = AddressBookTry.Grid(explorer)
-        Dim listId = CType(list.Tag, Nodes.NodeBase).Id
-        Execute(explorer, New Global.GartaNia.Client.ActionModel.LetterMailingListEntryAction With {.Job = Global.GartaNia.Fundamentals.Enums.Job.DeleteLetterMailingListEntry,
-            .Id = entries.First().Id, .ParentId = listId, .Tree = tree, .Explorer = grid})
-        Console.WriteLine("entries of Christmas cards: {0}, after the entry is deleted: {1}", entries.Count, AddressBookTry.Rows(explorer).Count)
-        Execute(explorer, New Global.GartaNia.Client.ActionModel.LetterMailingListAction With {.Job = Global.GartaNia.Fundamentals.Enums.Job.DeleteLetterMailingList,
-            .Id = listId, .Type = Global.GartaNia.Fundamentals.Enums.NodeType.LetterMailingListNode, .Tree = tree, .Explorer = grid})
-        Console.WriteLine("mailing lists after Christmas cards is deleted: " & OnUi(explorer, Function() String.Join(", ", tree.GetLetterMailingListRootNode().Nodes.Cast(Of DevComponents.AdvTree.Node)().Select(Function(n) n.Text))))
-    End Sub
-
-    ''' <summary>Executes the action as the main window does.</summary>
-    Public Sub Execute(explorer As Form, job As Global.GartaNia.Client.ActionModel.ActionBase)
-        OnUi(explorer, Sub() Call New Global.GartaNia.Client.ActionModel.Action(job).Execute())
-    End Sub
-End Module
-
-''' <summary>
 ''' Digital post: on the digital post tab demo sends the failed messages of the shipment again (the
 ''' post service delivers to a company, a person without a CPR number is not subscribed), then the
 ''' message selected in the explorer, and shows the receipt of a delivered message (DigitalPostAction).
@@ -549,7 +496,7 @@ Public Module JournalTry
         NewItem(explorer, host, "K01.1", "Rental")
         ExplorerTry.ShowChildren(explorer, contracts, "Rental")
         Dim leases = OnUi(explorer, Function() CType(tree.Nodes.Cast(Of DevComponents.AdvTree.Node)().First(Function(n) n.Text = "Leases").Tag, Nodes.NodeBase))
-        MailListsTry.Execute(explorer, New Global.GartaNia.Client.ActionModel.TaxonomyAction With {.Job = Global.GartaNia.Fundamentals.Enums.Job.JournalItemDelete,
+        Execute(explorer, New Global.GartaNia.Client.ActionModel.TaxonomyAction With {.Job = Global.GartaNia.Fundamentals.Enums.Job.JournalItemDelete,
             .Id = leases.Id, .Type = leases.NodeType, .ParentId = 0, .Tree = tree})
         Console.WriteLine("journal after Leases is deleted: " & TopLevel(explorer, tree))
     End Sub

@@ -4,10 +4,9 @@
 ' (committees, meetings, agenda items and the documents attached to them), the journal's items and
 ' the items filed under a journal item, the digital post shipments and their messages (sent through
 ' a stand-in of the post service the server hands them to), the envelopes sent for signing, the
-' documents published on an external site (a file site stands in for the site's server), the
-' letter mailing lists and their entries, and the user information and groups these tabs ask for.
-' Each answers from the data file in the element form the client's model writes and reads; what the
-' client saves is stored and loaded back.
+' documents published on an external site (a file site stands in for the site's server), and the
+' user information and groups these tabs ask for. Each answers from the data file in the element
+' form the client's model writes and reads; what the client saves is stored and loaded back.
 Partial Public Class JobHandler
 
     Private Const TASK_STATUS_COMPLETED As Integer = 2
@@ -258,34 +257,6 @@ Partial Public Class JobHandler
                 End If
                 Return String.Empty
 
-            ' ---- letter mailing lists (the address book's) and their entries ----
-            Case "LetterMailingList_Save"
-                Return SaveRecord(FirstObject(P_(p, "letterMailingList")), "LetterMailingList", "letterMailingListId").ToString()
-            Case "LetterMailingList_LoadById"
-                Return ObjectAnswer(_Data.FindRecord("LetterMailingList", "letterMailingListId", P_(p, "id")))
-            Case "LetterMailingList_CheckName"
-                ' True when no other list has the name.
-                Return (Not _Data.Records("LetterMailingList").Any(Function(l) Attr(l, "letterMailingListId") <> P_(p, "id") AndAlso
-                    String.Equals(Attr(l, "name"), P_(p, "name").Trim(), StringComparison.OrdinalIgnoreCase))).ToString()
-            Case "LetterMailingList_Delete"
-                ' The list and its entries.
-                For Each record As XElement In _Data.Records("LetterMailingList").Concat(_Data.Records("LetterMailingListEntry")).
-                    Where(Function(r) Attr(r, "letterMailingListId") = P_(p, "letterMailingListId")).ToList()
-                    record.Remove()
-                Next
-                _Data.Save()
-                Return String.Empty
-            Case "LoadLetterMailingListEntryByLetterMailingListId"
-                Return ListAnswer(_Data.Records("LetterMailingListEntry").Where(Function(e) Attr(e, "letterMailingListId") = P_(p, "letterMailingListId")))
-            Case "LoadLetterMailingListEntryById"
-                Return ObjectAnswer(_Data.FindRecord("LetterMailingListEntry", "letterMailingListEntryId", P_(p, "id")))
-            Case "DeleteLetterMailingListEntry"
-                Dim entry As XElement = _Data.FindRecord("LetterMailingListEntry", "letterMailingListEntryId", P_(p, "letterMailingListEntryId"))
-                If entry IsNot Nothing Then
-                    entry.Remove()
-                    _Data.Save()
-                End If
-                Return String.Empty
         End Select
         Return Nothing
     End Function

@@ -226,8 +226,6 @@ Partial Public Class JobHandler
                  "Agenda_MeetingLoadUpcoming", "Agenda_MeetingLoadCompleted", "Agenda_CommitteeMemberLoadByCommitteeId", "AgendaItem_Save", "AgendaItem_LoadById", "GartaNia_Fundamentals_Provider_AgendaAttachment_Save",
                  "GartaNia_Fundamentals_Provider_AgendaAttachment_LoadById", "GartaNia_Fundamentals_Provider_AgendaAttachment_LoadByAgendaItemId",
                  "GetOrganizationHierachyByItemId", "LoadSearchQuery", "LoadMessagesByShipmentId",
-                 "LetterMailingList_Save", "LetterMailingList_LoadById", "LetterMailingList_CheckName", "LetterMailingList_Delete",
-                 "LoadLetterMailingListEntryByLetterMailingListId", "LoadLetterMailingListEntryById", "DeleteLetterMailingListEntry",
                  "LoadShipmentById", "LoadMessageById", "RetryShipmentMessages", "RetryMessage",
                  "Taxonomy_Save", "Taxonomy_LoadById", "Taxonomy_CheckName", "Taxonomy_Delete", "Envelope_Save", "Envelope_LoadById", "Envelope_LoadActive",
                  "ExternalPublish_Sites_LoadAll", "ExternalPublishSite_LoadById", "ExternalPublishedElement_Publish", "ExternalPublishedElement_LoadAll",

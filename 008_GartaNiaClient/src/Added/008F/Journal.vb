@@ -58,7 +58,7 @@ Namespace UserInterface.Journal
     ''' that another item under the same parent has is refused.
     ''' </summary>
     Public Class JournalItemEditField
-        Inherits BaseClasses.NamedItemEditField
+        Inherits BaseClasses.GartaNiaObjectDocumentBase
 
         Private ReadOnly _Item As Fundamentals.Model.HierachyItems.Taxonomy.Item
         Private ReadOnly _AliasBox As New TextBox() With {.Dock = DockStyle.Top, .MaxLength = Fundamentals.Model.HierachyItems.Taxonomy.Item.AliasMaxlength}
@@ -76,8 +76,16 @@ Namespace UserInterface.Journal
         End Sub
 
         Public Overrides Function ValidateAndSave() As Boolean
-            Dim name As String = FreeName(_NameBox, Function(n) Fundamentals.Model.HierachyItems.Taxonomy.Item.CheckName(Provider, _Item.Id, n, _AliasBox.Text.Trim(), _Item.ParentId))
-            If name Is Nothing Then Return False
+            Dim name As String = _NameBox.Text.Trim()
+            Dim fault As String = String.Empty
+            If name = String.Empty Then
+                fault = Client.Label.GetLabel("@General_FieldIsMandatory")
+            ElseIf Not Fundamentals.Model.HierachyItems.Taxonomy.Item.CheckName(Provider, _Item.Id, name, _AliasBox.Text.Trim(), _Item.ParentId) Then
+                fault = Client.Label.GetLabel("@General_AnItemWithThatNameAlreadyExist")
+            End If
+            DocumentBaseErrorProvider.SetError(_NameBox, fault)
+            IsValidated = fault = String.Empty
+            If Not IsValidated Then Return False
             _Item.DisplayName = name
             _Item.Alias = _AliasBox.Text.Trim()
             _Item.Description = _DescriptionBox.Text
