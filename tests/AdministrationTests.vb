@@ -122,6 +122,17 @@ Public Class AdministrationTests
         Assert.False(String.IsNullOrEmpty(CStr(picture.Attribute("thumbPicture"))))
         Assert.Equal("/tmp/demo-home", CStr(data.Root.Element("users").Elements("account").Select(Function(a) a.Element("User")).Single(Function(u) CStr(u.Attribute("account")) = "demo").Attribute("homeDirectory")))
     End Sub
+
+    <Fact>
+    Public Sub Templates_TreeListsTheFoldersAFolderItsTemplatesAndAFolderSavedThroughTheModelShows()
+        Dim data As XDocument = Nothing
+        Dim output = RunJob("Templates", data)
+        Assert.Contains("children of @General_Templates: Letters" & vbLf, output)
+        Assert.Contains("templates of Letters: Standard letter | Reminder", output)
+        Assert.Contains("children of @General_Templates: Letters to customers | Contracts" & vbLf, output)
+        Assert.Contains(Records(data, "TemplateFolder"), Function(r) CStr(r.Attribute("name")) = "Contracts" AndAlso CStr(r.Attribute("id")) = "2" AndAlso CStr(r.Attribute("parentId")) = "199")
+        Assert.Contains(data.Root.Element("nodes").Elements("TemplateFolder"), Function(n) CStr(n.Attribute("name")) = "Letters to customers" AndAlso CStr(n.Attribute("nodeType")) = "210")
+    End Sub
 End Class
 
 ''' <summary>
@@ -495,5 +506,33 @@ Public Module CurrentUserTry
         home.BeginInvoke(New Windows.Forms.MethodInvoker(Sub() Member(Of DevComponents.DotNetBar.ButtonItem)(home, "SaveButtonItem").RaiseClick()))
         Settle(explorer)
         Console.WriteLine("home directory form closed: " & Not OnUi(explorer, Function() home.Visible))
+    End Sub
+End Module
+
+''' <summary>
+''' The templates window: its tree lists the template folders under the templates' root, the selected
+''' folder its templates; a folder renamed and one added through the model show in the tree loaded anew.
+''' </summary>
+Public Module TemplatesTry
+    Public Sub Run(explorer As Windows.Forms.Form)
+        ClickPanelButton(explorer, "TemplatesButtonItem")
+        Dim form = CType(ExplorerTry.WaitForForm("TemplateExplorerForm"), GartaNia.Client.UserInterface.Forms.TemplateExplorerForm)
+        Dim root = OnUi(form, Function() form.TemplateTree.Nodes(0))
+        Dim letters = ExplorerTry.ShowChildren(form, root, "Letters")
+        OnUi(form, Sub() form.TemplateTree.SelectedNode = letters)
+        Settle(form)
+        Console.WriteLine("templates of Letters: " & OnUi(form, Function() String.Join(" | ", form.TemplateTreeExplorer.OUItemList.Select(Function(i) i.ItemName))))
+
+        Dim provider = GartaNia.Client.Common.MyApplication.Provider
+        Dim folder = GartaNia.Fundamentals.Model.TemplateFolder.LoadById(provider, 1)
+        folder.Name = "Letters to customers"
+        folder.Save()
+        Dim added = GartaNia.Fundamentals.Model.TemplateFolder.Create(provider)
+        added.Name = "Contracts"
+        added.ParentId = 199
+        added.ParentType = GartaNia.Fundamentals.Enums.NodeType.VirtualNode
+        added.Save()
+        OnUi(form, Sub() form.TemplateTree.LoadChildNodes(root))
+        Console.WriteLine("children of {0}: {1}", root.Text, OnUi(form, Function() String.Join(" | ", root.Nodes.Cast(Of DevComponents.AdvTree.Node)().Select(Function(n) n.Text))))
     End Sub
 End Module

@@ -4,10 +4,14 @@
 ' webhooks, API applications, the mappings of cases to archives, the search templates, the mobile
 ' devices signed in, the action, search and permission logs, the log entries the client's forms
 ' write, the user's preferences the main window saves before it opens the settings, and the
-' current user's e-mail addresses and picture (the backstage's forms). Each list
+' current user's e-mail addresses and picture (the backstage's forms), and the folders of the
+' templates window (their templates are documents under them in the tree). Each list
 ' is read from the records of the data file in the element form the client's model writes, and
 ' what the client saves is written back in that form (a record with id 0 gets the next free id).
 Partial Public Class JobHandler
+
+    Private Const NODETYPE_TEMPLATE As String = "71"
+    Private Const NODETYPE_TEMPLATEFOLDER As Integer = 210
 
     ''' <summary>
     ''' The administration jobs of RunJob's Select.
@@ -110,6 +114,10 @@ Partial Public Class JobHandler
                     _Data.Save()
                 End If
                 Return String.Empty
+            Case "TemplateFolder_Save"
+                Return SaveTemplateFolder(FirstObject(P_(p, "templateFolder"))).ToString()
+            Case "TemplateFolder_LoadById"
+                Return ObjectAnswer(_Data.FindRecord("TemplateFolder", "id", P_(p, "templateFolderId")))
             Case "Save_PreferencesPerUser"
                 ' Preferences of every type are kept as UserPreferences records (as the loading jobs read them).
                 Dim preference As XElement = FirstObject(P_(p, "preference"))
@@ -128,16 +136,31 @@ Partial Public Class JobHandler
         Dim parent As XElement = _Data.FindRecord("OrganizationalUnit", "id", parentId)
         unit.SetAttributeValue("path", If(parent Is Nothing, "", CStr(parent.Attribute("path")) & "\") & CStr(unit.Attribute("name")))
         Dim id As Integer = StoreRecord(unit, "id")
-        Dim node As XElement = _Data.Nodes.FirstOrDefault(Function(n) CStr(n.Attribute("nodeType")) = "1" AndAlso CStr(n.Attribute("id")) = id.ToString())
-        If node Is Nothing Then
-            _Data.AddNode(New XElement("OU", New XAttribute("id", id), New XAttribute("name", CStr(unit.Attribute("name"))), New XAttribute("parent", parentId),
-                                       New XAttribute("parentNodeType", If(parentId = "0", "0", "1")), New XAttribute("nodeType", "1")))
-        Else
-            node.SetAttributeValue("name", CStr(unit.Attribute("name")))
-            _Data.Save()
-        End If
+        ShowAsNode("OU", id, 1, CStr(unit.Attribute("name")), parentId, If(parentId = "0", "0", "1"))
         Return id
     End Function
+
+    ''' <summary>
+    ''' Stores the template folder and shows it in the templates tree under its parent (the tree's
+    ''' root is the virtual node of the templates).
+    ''' </summary>
+    Private Function SaveTemplateFolder(ByVal folder As XElement) As Integer
+        Dim id As Integer = StoreRecord(folder, "id")
+        ShowAsNode("TemplateFolder", id, NODETYPE_TEMPLATEFOLDER, CStr(folder.Attribute("name")), CStr(folder.Attribute("parentId")), CStr(folder.Attribute("parentType")))
+        Return id
+    End Function
+
+    ''' <summary>A new record's tree node under its parent; a stored one's node takes its new name.</summary>
+    Private Sub ShowAsNode(ByVal elementName As String, ByVal id As Integer, ByVal nodeType As Integer, ByVal name As String, ByVal parentId As String, ByVal parentNodeType As String)
+        Dim node As XElement = _Data.Nodes.FirstOrDefault(Function(n) CStr(n.Attribute("nodeType")) = nodeType.ToString() AndAlso CStr(n.Attribute("id")) = id.ToString())
+        If node Is Nothing Then
+            _Data.AddNode(New XElement(elementName, New XAttribute("id", id), New XAttribute("name", name), New XAttribute("parent", parentId),
+                                       New XAttribute("parentNodeType", parentNodeType), New XAttribute("nodeType", nodeType)))
+        Else
+            node.SetAttributeValue("name", name)
+            _Data.Save()
+        End If
+    End Sub
 
     Private Function LinkedPictureOf(ByVal tableId As String, ByVal recordId As String) As XElement
         Return _Data.Records("LinkedPicture").FirstOrDefault(Function(r) CStr(r.Attribute("tableId")) = tableId AndAlso CStr(r.Attribute("recordId")) = recordId)

@@ -138,7 +138,8 @@ Partial Public Class JobHandler
             Case "NodeBase_LoadTreeLevel"
                 Dim addressBookLevel As IEnumerable(Of XElement) = AddressBookTreeLevel(p)
                 If addressBookLevel IsNot Nothing Then Return ListAnswer(addressBookLevel)
-                Return ListAnswer(TreeLevel(CInt(P_(p, "parentId")), CInt(P_(p, "parentType")), P_(p, "showDocuments") = "1"))
+                ' A level of the templates (nodeType Template) holds the template documents too.
+                Return ListAnswer(TreeLevel(CInt(P_(p, "parentId")), CInt(P_(p, "parentType")), P_(p, "showDocuments") = "1" OrElse P_(p, "nodeType") = NODETYPE_TEMPLATE))
             Case "NodeBase_LoadByIdAndType"
                 Return ObjectAnswer(WithHasChildren(_Data.Nodes.FirstOrDefault(Function(n) CStr(n.Attribute("id")) = P_(p, "id") AndAlso CStr(n.Attribute("nodeType")) = P_(p, "nodeType")), True))
             Case "OrganizationalUnitLoadById"
@@ -231,7 +232,7 @@ Partial Public Class JobHandler
                  "LoadAllReports", "SaveReport", "WebHook_Save", "APIApplication_Save", "LoadAllCaseArchiveMappings", "SaveCaseArchiveMapping",
                  "SearchCriteria_Save", "UserMobile_LoadAll", "UserMobile_Expire", "LoadLog", "SaveLog", "Log_Search_LoadLog", "PermissionLogLoadPermissionLog",
                  "Save_PreferencesPerUser", "EmailAddress_Model_SaveList", "LoadLinkedPictureByRecordId",
-                 "SaveLinkedPicture", "SaveThumbLinkedPicture", "DeleteLinkedPictureByRecordId"
+                 "SaveLinkedPicture", "SaveThumbLinkedPicture", "DeleteLinkedPictureByRecordId", "TemplateFolder_Save", "TemplateFolder_LoadById"
                 Return RunAdministrationJob(name, p, caller)
 
             ' ---- the forms explorer: the form designer's forms (JobHandler.Forms.vb) ----

@@ -196,7 +196,8 @@ Namespace UserInterface.OU
         Private Shared Sub CopyMatchingProperties(source As Object, target As OUItem)
             For Each targetProperty As PropertyInfo In GetType(OUItem).GetProperties(BindingFlags.Public Or BindingFlags.Instance)
                 If Not targetProperty.CanWrite Then Continue For
-                Dim sourceProperty As PropertyInfo = source.GetType().GetProperty(targetProperty.Name, BindingFlags.Public Or BindingFlags.Instance)
+                ' The first of the name is the most derived one (a Shadows property, as the document's, hides its base's).
+                Dim sourceProperty As PropertyInfo = source.GetType().GetProperties(BindingFlags.Public Or BindingFlags.Instance).FirstOrDefault(Function(p) p.Name = targetProperty.Name)
                 If sourceProperty Is Nothing OrElse Not sourceProperty.CanRead OrElse sourceProperty.GetIndexParameters().Length > 0 Then Continue For
                 If Not targetProperty.PropertyType.IsAssignableFrom(sourceProperty.PropertyType) Then Continue For
                 targetProperty.SetValue(target, sourceProperty.GetValue(source))
