@@ -14,7 +14,7 @@ Imports GartaNia.SharedControls.UITypeEditors.ActivityDesigner
 ' studio's own code and 009's WebService provider, against the application-server stand-in
 ' (stubs/GartaNiaServer) started on a free port of 127.0.0.1 with a copy of its data file (workflows 1 and 2
 ' on documents, 3 on files).
-Public Class StudioTests
+Partial Public Class StudioTests
     Implements IDisposable
 
     Private ReadOnly _server As Process
@@ -41,14 +41,24 @@ Public Class StudioTests
 
     ' ---- the main window, behind the licence checks ----
 
+    ''' <summary>The main window behind the checks: its grid lists the stand-in's workflows of documents.</summary>
+    <Fact>
+    Public Sub MainWindowBehindTheLicenceChecksListsTheWorkflows()
+        InStudio(Sub(studio)
+                     ' Each row paints the workflow item it is bound to.
+                     Dim grid = Find(Of DataGridView)(studio, "CustomDataGridViewX")
+                     Assert.Equal({"Contract approval (1)", "Invoice review (1)"},
+                                  grid.Rows.Cast(Of DataGridViewRow)().Select(Function(row) DirectCast(row.DataBoundItem, WorkflowSearchResultItem).Name).ToArray())
+                 End Sub)
+    End Sub
+
     ''' <summary>
     ''' Begins behind the studio's licence checks as ../shared/try does: the licence object the checks would
     ''' hand on is put where they leave it; then the start's own security log-on (it finds that licence and
-    ''' counts the concurrent users against it) and the main window, opened with the studio's /studio key, whose
-    ''' grid lists the stand-in's workflows of documents.
+    ''' counts the concurrent users against it) and the main window, opened with the studio's /studio key; work
+    ''' runs on it, the windows it opens answered as asked (WhenShown).
     ''' </summary>
-    <Fact>
-    Public Sub MainWindowBehindTheLicenceChecksListsTheWorkflows()
+    Private Sub InStudio(work As Action(Of ManagementStudio))
         Dim app = Global.GartaNia.Workflow.Studio.My.Application
         Dim licenceFields = PutLicenceBehindTheChecks(app)
         Dim previousSettingsProvider = Settings.SharedProvider
@@ -66,10 +76,7 @@ Public Class StudioTests
             app.GetType().GetProperty("InternalCommandLine", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(app, Array.AsReadOnly({"/studio"}))
             Using studio As New ManagementStudio()
                 studio.Show() : Application.DoEvents()
-                ' Each row paints the workflow item it is bound to.
-                Dim grid = Find(Of DataGridView)(studio, "CustomDataGridViewX")
-                Assert.Equal({"Contract approval (1)", "Invoice review (1)"},
-                             grid.Rows.Cast(Of DataGridViewRow)().Select(Function(row) DirectCast(row.DataBoundItem, WorkflowSearchResultItem).Name).ToArray())
+                AnswerWindows(studio, Sub() work(studio))
             End Using
         Finally
             Settings.SharedProvider = previousSettingsProvider

@@ -37,6 +37,8 @@ Public Class StudioDataGridViewX
     End Sub
 
     Public Sub RefreshGrid(Optional sort As Boolean = False)
+        ' The workflow list raises no change events: the grid takes its added and removed rows from here.
+        Me.BindingSource.ResetBindings(False)
         ' Sorting again with the current column and direction puts changed or added rows back in
         ' order.
         If sort Then

@@ -231,6 +231,11 @@ Partial Public Class JobHandler
                  "SaveLinkedPicture", "SaveThumbLinkedPicture", "DeleteLinkedPictureByRecordId"
                 Return RunAdministrationJob(name, p, caller)
 
+            ' ---- the Workflow Studio's Studio tab: names, copies, deletion, related types, permissions (JobHandler.Studio.vb) ----
+            Case "Workflow_CheckName", "Workflow_Copy", "Workflow_Disable", "Workflow_Delete", "Workflow_LoadRelatedObjectTypeIds",
+                 "Workflow_SaveRelatedObjectTypeIds", "WorkflowCopyPermissionAndTypes", "LoadPermissionByNodeIdAndType"
+                Return RunStudioJob(name, p, caller)
+
             ' ---- what the user may do on a record (JobHandler.Permission.vb) ----
             Case "LoadPermission", "HasPermission"
                 Return RunPermissionJob(name, p, caller)

@@ -20,6 +20,10 @@ Namespace Global.GartaNia.Client.Forms.Permission
             Controls.Add(_Grid)
             Controls.Add(_CloseButton)
             AcceptButton = _CloseButton
+            ' Who is given which role (a permission's user or group is loaded only on request).
+            _Grid.AutoGenerateColumns = False
+            _Grid.Columns.Add(New System.Windows.Forms.DataGridViewTextBoxColumn() With {.Name = "Name", .DataPropertyName = "Name", .HeaderText = Fundamentals.Label.GetLabel("@General_Name")})
+            _Grid.Columns.Add(New System.Windows.Forms.DataGridViewTextBoxColumn() With {.Name = "RoleName", .DataPropertyName = "RoleName", .HeaderText = Fundamentals.Label.GetLabel("@General_Role")})
             Dim provider = Global.GartaNia.SharedControls.My.Application.Provider
             If provider IsNot Nothing Then
                 _Grid.DataSource = Fundamentals.Model.Permission.AllowablePermission.LoadByNodeIdAndType(provider, recordId, nodeType)

@@ -244,7 +244,7 @@ Public Class WorkflowEditField
 
     Private Function SaveWorkFlow() As Boolean
 
-        Me.ValidateAll()
+        Me.ValidateAll(True)
         If Me.IsValidated Then
             SetWorkflowProperties()
 
@@ -274,7 +274,7 @@ Public Class WorkflowEditField
 
     Private Sub CreateButton_Click(sender As System.Object, e As System.EventArgs) Handles CreateButtonX.Click
 
-        Me.ValidateAll()
+        Me.ValidateAll(True)
 
         'Hvis det er valgt å gå over til 2.0, skal ikke brukeren få advarsel
         If Not NewWorkflowCheckBoxX.Checked AndAlso MyApplication.MsgBoxCustom(Label.GetLabel("@Workflow_WarningOldCreateWorkflow"),

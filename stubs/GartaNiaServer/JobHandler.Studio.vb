@@ -1,0 +1,121 @@
+' Stands in for the jobs of the GartaNia application server that the Workflow Studio's Studio tab sends
+' beyond loading and saving a workflow (JobHandler.Workflow.vb): a name already in use, copying a
+' workflow with its latest version, disabling (the studio's delete) and deleting one, the record types a
+' workflow is related to (WorkflowRelatedObjectType records of the data file), copying those and the
+' permissions to another workflow, and the permissions given on a workflow (AllowableUserPermission
+' records of table 44, the workflows' table, in the model's element form).
+Partial Public Class JobHandler
+
+    Private Const TABLE_WORKFLOW As String = "44"
+    Private Const NODETYPE_WORKFLOW As String = "62"
+
+    ''' <summary>
+    ''' The Studio tab's jobs of RunJob's Select.
+    ''' </summary>
+    Private Function RunStudioJob(ByVal name As String, ByVal p As Dictionary(Of String, String), ByVal caller As CallContext) As String
+        Select Case name
+            Case "Workflow_CheckName"
+                ' True: another workflow (not deleted) has that name already.
+                Return Workflows().Any(Function(w) CStr(w.Attribute("workflowId")) <> P_(p, "workflowId") AndAlso
+                                           String.Equals(CStr(w.Attribute("name")), P_(p, "name"), StringComparison.OrdinalIgnoreCase)).ToString()
+            Case "Workflow_Copy"
+                Return ObjectAnswer(CopyWorkflow(P_(p, "sourceWorkflowId"), P_(p, "newName"), caller))
+            Case "Workflow_Disable"
+                Dim workflow As XElement = _Data.FindRecord("Workflow", "workflowId", P_(p, "id"))
+                If workflow Is Nothing Then Return False.ToString()
+                workflow.SetAttributeValue("isDeleted", "1")
+                _Data.Save()
+                Return True.ToString()
+            Case "Workflow_Delete"
+                For Each version In VersionsOf(P_(p, "id"))
+                    Dim versionId As String = CStr(version.Attribute("workflowVersionId"))
+                    _Data.Records("WorkflowVersionProperty").Where(Function(r) CStr(r.Attribute("workflowVersionId")) = versionId).Remove()
+                    _Data.Records("WorkflowVersionMethod").Where(Function(r) CStr(r.Attribute("workflowVersionId")) = versionId).Remove()
+                    version.Remove()
+                Next
+                DeleteRecord("Workflow", "workflowId", P_(p, "id"))
+                Return String.Empty
+            Case "Workflow_LoadRelatedObjectTypeIds"
+                Return String.Join(",", RelatedTypes(P_(p, "workflowId"), P_(p, "tableId")).Select(Function(r) CStr(r.Attribute("objectTypeId"))))
+            Case "Workflow_SaveRelatedObjectTypeIds"
+                RelatedTypes(P_(p, "workflowId"), P_(p, "tableId")).Remove()
+                For Each id In P_(p, "ids").Split({","c}, StringSplitOptions.RemoveEmptyEntries)
+                    _Data.AddRecord(New XElement("WorkflowRelatedObjectType", New XAttribute("workflowId", P_(p, "workflowId")), New XAttribute("tableId", P_(p, "tableId")), New XAttribute("objectTypeId", id)))
+                Next
+                _Data.Save()
+                Return String.Empty
+            Case "WorkflowCopyPermissionAndTypes"
+                CopyPermissionsAndTypes(P_(p, "workflowId"), P_(p, "targetWorkflowId"), Boolean.Parse(P_(p, "copyPermissions")), Boolean.Parse(P_(p, "copyTypes")))
+                Return String.Empty
+            Case "LoadPermissionByNodeIdAndType"
+                If P_(p, "nodeType") <> NODETYPE_WORKFLOW Then Return ListAnswer(Enumerable.Empty(Of XElement)())
+                Return ListAnswer(WorkflowPermissions(P_(p, "nodeId")))
+        End Select
+        Return Nothing
+    End Function
+
+    Private Function RelatedTypes(ByVal workflowId As String, ByVal tableId As String) As IEnumerable(Of XElement)
+        Return _Data.Records("WorkflowRelatedObjectType").Where(Function(r) CStr(r.Attribute("workflowId")) = workflowId AndAlso CStr(r.Attribute("tableId")) = tableId).ToList()
+    End Function
+
+    Private Function WorkflowPermissions(ByVal workflowId As String) As IEnumerable(Of XElement)
+        Return _Data.Records("AllowableUserPermission").Where(Function(r) CStr(r.Attribute("tableId")) = TABLE_WORKFLOW AndAlso CStr(r.Attribute("recordId")) = workflowId).ToList()
+    End Function
+
+    ''' <summary>
+    ''' A new workflow of that name with the source's settings, unpublished, and the source's latest
+    ''' version (its properties and methods) as its version 1, the class name in the xoml made its own.
+    ''' </summary>
+    Private Function CopyWorkflow(ByVal sourceId As String, ByVal newName As String, ByVal caller As CallContext) As XElement
+        Dim source As XElement = _Data.FindRecord("Workflow", "workflowId", sourceId)
+        If source Is Nothing Then Throw New ArgumentException(String.Format("Workflow {0} does not exist.", sourceId), "sourceWorkflowId")
+        Dim copy As New XElement(source)
+        copy.SetAttributeValue("workflowId", 0)
+        copy.SetAttributeValue("guid", Nothing)
+        copy.SetAttributeValue("name", newName)
+        copy.SetAttributeValue("published", DateTime.MinValue.ToString("u"))
+        copy.SetAttributeValue("publishedVersion", 0)
+        Dim id As String = SaveWorkflow(copy, caller).ToString()
+        Dim latest As XElement = VersionsOf(sourceId).FirstOrDefault()
+        If latest IsNot Nothing Then
+            Dim version As New XElement(latest)
+            Dim xoml As String = Text.Encoding.UTF8.GetString(Convert.FromBase64String(CStr(latest.Attribute("xomlFile"))))
+            xoml = Text.RegularExpressions.Regex.Replace(xoml, Text.RegularExpressions.Regex.Escape(CStr(source.Attribute("guid"))) & "_build\d+", CStr(copy.Attribute("guid")) & "_build1")
+            version.SetAttributeValue("workflowVersionId", 0)
+            version.SetAttributeValue("workflowId", id)
+            version.SetAttributeValue("version", 1)
+            version.SetAttributeValue("published", 0)
+            version.SetAttributeValue("publishedFileName", String.Empty)
+            version.SetAttributeValue("xomlFile", Convert.ToBase64String(Text.Encoding.UTF8.GetBytes(xoml)))
+            Dim versionId As String = StoreRecord(version, "workflowVersionId").ToString()
+            For Each partName In {"WorkflowVersionProperty", "WorkflowVersionMethod"}
+                For Each part In _Data.Records(partName).Where(Function(r) CStr(r.Attribute("workflowVersionId")) = CStr(latest.Attribute("workflowVersionId"))).ToList()
+                    Dim partCopy As New XElement(part)
+                    partCopy.SetAttributeValue(Char.ToLowerInvariant(partName(0)) & partName.Substring(1) & "Id", 0)
+                    partCopy.SetAttributeValue("workflowVersionId", versionId)
+                    StoreRecord(partCopy, Char.ToLowerInvariant(partName(0)) & partName.Substring(1) & "Id")
+                Next
+            Next
+        End If
+        Return copy
+    End Function
+
+    Private Sub CopyPermissionsAndTypes(ByVal sourceId As String, ByVal targetId As String, ByVal copyPermissions As Boolean, ByVal copyTypes As Boolean)
+        If copyTypes Then
+            For Each related In _Data.Records("WorkflowRelatedObjectType").Where(Function(r) CStr(r.Attribute("workflowId")) = sourceId).ToList()
+                Dim relatedCopy As New XElement(related)
+                relatedCopy.SetAttributeValue("workflowId", targetId)
+                _Data.AddRecord(relatedCopy)
+            Next
+        End If
+        If copyPermissions Then
+            For Each permission In WorkflowPermissions(sourceId)
+                Dim permissionCopy As New XElement(permission)
+                permissionCopy.SetAttributeValue("permissionId", 0)
+                permissionCopy.SetAttributeValue("recordId", targetId)
+                StoreRecord(permissionCopy, "permissionId")
+            Next
+        End If
+    End Sub
+
+End Class

@@ -1,0 +1,216 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports GartaNia.Fundamentals.Enums
+Imports GartaNia.Workflow.Studio
+
+' The Studio tab's jobs, each from its ribbon button in the studio's main window behind its licence
+' checks (StudioTests.InStudio), the dialogs they open answered as a user would (WhenShown), what they
+' saved read again from the stand-in.
+Partial Public Class StudioTests
+
+    ' ---- the Studio tab's jobs ----
+
+    <Fact>
+    Public Sub CopyEditPropertiesAndDeleteFromTheRibbon()
+        InStudio(Sub(studio)
+                     SelectWorkflow(studio, "Contract approval")
+                     ' The copy of a version 1 workflow is confirmed first, then named.
+                     WhenShown("Form", Sub(box) Find(Of Button)(box, "save").PerformClick())
+                     WhenShown("NewNameSelection", Sub(dialog)
+                                                       Find(Of TextBox)(dialog, "NameTextBoxTrim").Text = "Contract approval 2"
+                                                       Find(Of Button)(dialog, "OKButtonX").PerformClick()
+                                                   End Sub)
+                     studio.CopyWorkflowButtonItem.RaiseClick()
+                     Assert.Equal("Contract approval 2", studio.WorkflowAreaManager.SelectedWorkflow.Name)
+
+                     ' Saving a version 1 workflow's properties is confirmed too.
+                     WhenShown("WorkflowEditField", Sub(dialog)
+                                                        Find(Of TextBox)(dialog, "DescriptionTextBox").Text = "Approval of a changed contract"
+                                                        Find(Of Button)(dialog, "CreateButtonX").PerformClick()
+                                                    End Sub)
+                     WhenShown("Form", Sub(box) Find(Of Button)(box, "save").PerformClick())
+                     studio.EditPropertiesButtonItem.RaiseClick()
+
+                     SelectWorkflow(studio, "Invoice review")
+                     WhenShown("MessageBoxForm", Sub(box) ClickButton(box, "Yes"))
+                     studio.DeleteWorkflowButtonItem.RaiseClick()
+                     Assert.DoesNotContain("Invoice review", Listed(studio))
+                     ' Shown again after a refresh: the list as the panel loads it anew.
+                     studio.WorkflowAreaManager.GartaNiaObjectItemPanel.TableId = TableId.File
+                     studio.WorkflowAreaManager.GartaNiaObjectItemPanel.TableId = TableId.Document
+                     Assert.Equal({"Contract approval", "Contract approval 2"}, Listed(studio).OrderBy(Function(name) name))
+                 End Sub)
+        Dim copy = Global.GartaNia.Fundamentals.Model.Workflow.Workflow.LoadByTableId(_provider, TableId.Document, False).Single(Function(w) w.Name = "Contract approval 2")
+        Assert.Equal("Approval of a changed contract", copy.Description)
+        Dim version = Global.GartaNia.Fundamentals.Model.Workflow.WorkflowVersion.LoadLatestVersion(_provider, copy.WorkflowId)
+        Assert.Equal(1, version.Version)
+        Assert.Contains("x:Class=""Workflow_" & copy.GUID & "_build1""", Text.Encoding.UTF8.GetString(version.XomlFile))
+    End Sub
+
+    <Fact>
+    Public Sub RelatedTypesAndPermissionsOfAWorkflow()
+        Dim permissions As String = Nothing, related As String = Nothing
+        InStudio(Sub(studio)
+                     SelectWorkflow(studio, "Contract approval")
+                     WhenShown("PermissionList", Sub(dialog)
+                                                     permissions = String.Join(", ", FindOf(Of DataGridView)(dialog).Rows.Cast(Of DataGridViewRow)().
+                                                                               Select(Function(row) CStr(row.Cells("Name").Value) & " " & CStr(row.Cells("RoleName").Value)))
+                                                     DirectCast(dialog.AcceptButton, Button).PerformClick()
+                                                 End Sub)
+                     studio.StudioPermissionsButtonItem.RaiseClick()
+
+                     Assert.True(studio.ManageRelatedTypesButtonItem.Enabled)
+                     WhenShown("MultipleItemsSelectionDialog`1", Sub(dialog)
+                                                                     Dim types = FindOf(Of CheckedListBox)(dialog)
+                                                                     related = String.Join(", ", types.CheckedItems.Cast(Of String)())
+                                                                     types.SetItemChecked(types.Items.IndexOf("Contract"), True)
+                                                                     DirectCast(dialog.AcceptButton, Button).PerformClick()
+                                                                 End Sub)
+                     studio.ManageRelatedTypesButtonItem.RaiseClick()
+                 End Sub)
+        Assert.Equal("Demo User Workflow designer", permissions)
+        ' The dialog shows the type related before checked.
+        Assert.Equal("General document", related)
+        Assert.Equal({1, 2}, Global.GartaNia.Fundamentals.Model.Workflow.Workflow.LoadRelatedObjectTypeIds(_provider, 1, TableId.Document))
+    End Sub
+
+    <Fact>
+    Public Sub ExportedWorkflowIsImportedUnderANewName()
+        Dim file = Path.Combine(Path.GetTempPath(), "studio-export-" & Guid.NewGuid().ToString("N") & ".xml")
+        Try
+            InStudio(Sub(studio)
+                         SelectWorkflow(studio, "Contract approval")
+                         WhenShown("DialogForm", Sub(dialog) ChooseFile(dialog, file))
+                         studio.ExportWorkflowButtonItem.RaiseClick()
+
+                         ' The name is in use: the import asks for another.
+                         WhenShown("DialogForm", Sub(dialog) ChooseFile(dialog, file))
+                         WhenShown("ImportWorkflowNewName", Sub(dialog)
+                                                                Find(Of TextBox)(dialog, "NameTextBoxTrim").Text = "Contract approval (imported)"
+                                                                Find(Of Button)(dialog, "OKButtonX").PerformClick()
+                                                            End Sub)
+                         studio.ImportWorkflowButtonItem.RaiseClick()
+                         Assert.Contains("Contract approval (imported)", Listed(studio))
+                     End Sub)
+            Dim imported = Global.GartaNia.Fundamentals.Model.Workflow.Workflow.LoadByTableId(_provider, TableId.Document, False).Single(Function(w) w.Name = "Contract approval (imported)")
+            Dim version = Global.GartaNia.Fundamentals.Model.Workflow.WorkflowVersion.LoadLatestVersion(_provider, imported.WorkflowId)
+            Assert.False(version.Published)
+            Assert.Contains("CodeActivity x:Name=""Step1""", Text.Encoding.UTF8.GetString(version.XomlFile))
+            Assert.Equal("approverId", Assert.Single(Global.GartaNia.Fundamentals.Model.Workflow.WorkflowVersionProperty.LoadByWorkflowVersionId(_provider, version.WorkflowVersionId)).Name)
+        Finally
+            If IO.File.Exists(file) Then IO.File.Delete(file)
+        End Try
+    End Sub
+
+    ' ---- the harmless mistakes: the studio's own messages ----
+
+    <Fact>
+    Public Sub NewWorkflowWithoutANameAndAnImportOfNoExportAreRefused()
+        Dim file = Path.Combine(Path.GetTempPath(), "studio-noexport-" & Guid.NewGuid().ToString("N") & ".xml")
+        IO.File.WriteAllText(file, "Minutes of the board meeting")
+        Dim nameError As String = Nothing, importMessage As String = Nothing, createEnabled As Boolean = True
+        Try
+            InStudio(Sub(studio)
+                         WhenShown("WorkflowEditField", Sub(dialog)
+                                                            Dim create = Find(Of Button)(dialog, "CreateButtonX")
+                                                            create.PerformClick()
+                                                            createEnabled = create.Enabled
+                                                            nameError = DirectCast(Member(dialog, "ErrorProvider"), ErrorProvider).GetError(Find(Of Control)(dialog, "WFNameTextBox"))
+                                                            Find(Of Button)(dialog, "CancelButtonX").PerformClick()
+                                                        End Sub)
+                         ' The New button's job (StudioAreaManager.CreateNewWorkflow) names 013's WPF DesignerWindow,
+                         ' which Mono cannot load: its name dialog is opened as that job opens it.
+                         Dim workflow = Global.GartaNia.Fundamentals.Model.Workflow.Workflow.Create(_provider)
+                         workflow.TableId = studio.WorkflowAreaManager.GartaNiaObjectItemPanel.TableId
+                         Using dialog As New Global.GartaNia.SharedControls.Workflow.WorkflowEditField(workflow, False)
+                             Assert.Equal(DialogResult.Cancel, dialog.ShowDialog())
+                         End Using
+
+                         WhenShown("DialogForm", Sub(dialog) ChooseFile(dialog, file))
+                         WhenShown("MessageBoxForm", Sub(box)
+                                                         importMessage = CStr(Member(box, "msgbox_text"))
+                                                         ClickButton(box, "OK")
+                                                     End Sub)
+                         studio.ImportWorkflowButtonItem.RaiseClick()
+                     End Sub)
+        Finally
+            IO.File.Delete(file)
+        End Try
+        Assert.False(createEnabled)
+        Assert.Contains("Workflow_NameMustBeFilled", nameError)
+        Assert.Contains("Workflow_NotValidExportFile", importMessage)
+        Assert.Equal(3, Global.GartaNia.Fundamentals.Model.Workflow.Workflow.LoadAll(_provider, False).Count)
+    End Sub
+
+    ' ---- driving the studio ----
+
+    ''' <summary>The row of the workflow of that name, selected as a click selects it.</summary>
+    Private Shared Sub SelectWorkflow(studio As ManagementStudio, name As String)
+        Dim grid = Find(Of DataGridView)(studio, "CustomDataGridViewX")
+        Dim row = grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) DirectCast(r.DataBoundItem, WorkflowSearchResultItem).Workflow.Name = name)
+        grid.CurrentCell = row.Cells.Cast(Of DataGridViewCell)().First(Function(c) c.Visible)
+        row.Selected = True
+        Application.DoEvents()
+    End Sub
+
+    Private Shared Function Listed(studio As ManagementStudio) As String()
+        Return studio.WorkflowAreaManager.WorkflowToDisplay.Select(Function(item) item.Workflow.Name).ToArray()
+    End Function
+
+    Private Shared Sub ClickButton(form As Form, text As String)
+        AllControls(form).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = text).PerformClick()
+    End Sub
+
+    Private Shared Function FindOf(Of T As Control)(parent As Control) As T
+        Return AllControls(parent).OfType(Of T)().First()
+    End Function
+
+    Private Shared Function AllControls(parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
+    End Function
+
+    ''' <summary>The file name typed into Mono's file dialog, its Open/Save button clicked.</summary>
+    Private Shared Sub ChooseFile(dialogForm As Form, fileName As String)
+        Dim fileDialog = Member(dialogForm, "owner")
+        DirectCast(Member(fileDialog, "fileNameComboBox"), ComboBox).Text = fileName
+        GetType(FileDialog).GetMethod("OnClickOpenSaveButton", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(fileDialog, {Nothing, EventArgs.Empty})
+    End Sub
+
+    Private ReadOnly _answers As New Queue(Of KeyValuePair(Of String, Action(Of Form)))
+
+    ''' <summary>Once a window of that class is shown (after the ones asked for before), the user does work in it.</summary>
+    Private Sub WhenShown(typeName As String, work As Action(Of Form))
+        _answers.Enqueue(New KeyValuePair(Of String, Action(Of Form))(typeName, work))
+    End Sub
+
+    ''' <summary>
+    ''' Answers the windows asked for in turn while work runs; a window nobody answers within a minute
+    ''' is closed, so that a broken job ends its test.
+    ''' </summary>
+    Private Sub AnswerWindows(studio As Form, work As Action)
+        Dim since = DateTime.Now
+        Dim timer As New Timer With {.Interval = 250}
+        AddHandler timer.Tick, Sub()
+                                   Dim shown = Application.OpenForms.Cast(Of Form)().Where(Function(f) f IsNot studio AndAlso f.Visible).LastOrDefault()
+                                   If shown Is Nothing Then Return
+                                   If _answers.Count > 0 AndAlso shown.GetType().Name = _answers.Peek().Key Then
+                                       since = DateTime.Now
+                                       ' Posted, so that the timer ticks on in the windows the work opens.
+                                       Dim answer = _answers.Dequeue().Value
+                                       shown.BeginInvoke(New MethodInvoker(Sub() answer(shown)))
+                                   ElseIf DateTime.Now - since > TimeSpan.FromMinutes(1) Then
+                                       since = DateTime.Now
+                                       Console.WriteLine("unanswered: {0} {1}: {2}", shown.GetType().Name, shown.Text, Texts(shown))
+                                       shown.Close()
+                                   End If
+                               End Sub
+        timer.Start()
+        Try
+            work()
+        Finally
+            timer.Dispose()
+        End Try
+        Assert.Empty(_answers)
+    End Sub
+
+End Class
