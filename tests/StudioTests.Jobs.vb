@@ -102,6 +102,41 @@ Partial Public Class StudioTests
         End Try
     End Sub
 
+    ' ---- the Event Manager tab ----
+
+    <Fact>
+    Public Sub EventManagerLinksAWorkflowToAnEventForATypeAndSavesIt()
+        Dim before As String = Nothing, after As String = Nothing
+        InStudio(Sub(studio)
+                     studio.MainRibbonControl.SelectedRibbonTabItem = studio.EventManagerRibbonTabItem
+                     Dim references = studio.EventManagerAreaManager.EventWorkflowReferences
+                     Dim events = DirectCast(Member(references, "SystemEventsListView"), ListView)
+                     Dim workflows = DirectCast(Member(references, "WorkflowsListView"), ListView)
+                     Dim types = DirectCast(Member(references, "ObjectTypesListView"), ListView)
+                     ' In the data, creating a document of the general type starts Invoice review.
+                     Item(events, "Document created").Selected = True
+                     Item(workflows, "Invoice review").Selected = True
+                     before = Checked(workflows) & " / " & Checked(types)
+                     ' Changing a contract starts it too: the link checked, then every type but the contract unchecked.
+                     Item(events, "Document changed").Selected = True
+                     Item(workflows, "Invoice review").Selected = True
+                     Item(workflows, "Invoice review").Checked = True
+                     Item(types, "General document").Checked = False
+                     Assert.True(studio.EventManagerSaveButtonItem.Enabled)
+                     studio.EventManagerSaveButtonItem.RaiseClick()
+                     ' Refresh: the links as the server gives them back.
+                     studio.EventManagerUndoButtonItem.RaiseClick()
+                     Item(events, "Document changed").Selected = True
+                     Item(workflows, "Invoice review").Selected = True
+                     after = Checked(workflows) & " / " & Checked(types)
+                 End Sub)
+        Assert.Equal("Invoice review / General document", before)
+        Assert.Equal("Invoice review / Contract", after)
+        Dim saved = Global.GartaNia.Fundamentals.Model.Workflow.WorkflowSystemEvent.LoadAll(_provider).Single(Function(link) link.SystemEventId = 2)
+        Assert.Equal(2, saved.WorkflowId)
+        Assert.Contains("conditionCell valueMember='2'", saved.Condition)
+    End Sub
+
     ' ---- the harmless mistakes: the studio's own messages ----
 
     <Fact>
@@ -152,6 +187,14 @@ Partial Public Class StudioTests
         row.Selected = True
         Application.DoEvents()
     End Sub
+
+    Private Shared Function Item(list As ListView, text As String) As ListViewItem
+        Return list.Items.Cast(Of ListViewItem)().First(Function(i) i.Text = text)
+    End Function
+
+    Private Shared Function Checked(list As ListView) As String
+        Return String.Join(", ", list.Items.Cast(Of ListViewItem)().Where(Function(i) i.Checked).Select(Function(i) i.Text))
+    End Function
 
     Private Shared Function Listed(studio As ManagementStudio) As String()
         Return studio.WorkflowAreaManager.WorkflowToDisplay.Select(Function(item) item.Workflow.Name).ToArray()

@@ -3,7 +3,9 @@
 ' workflow with its latest version, disabling (the studio's delete) and deleting one, the record types a
 ' workflow is related to (WorkflowRelatedObjectType records of the data file), copying those and the
 ' permissions to another workflow, and the permissions given on a workflow (AllowableUserPermission
-' records of table 44, the workflows' table, in the model's element form).
+' records of table 44, the workflows' table, in the model's element form); for its Event Manager tab, the
+' links of workflows to the system events that start them (WorkflowSystemEvent records: the workflow, the
+' event and the condition on the record's type) and the forms of a kind (MetaForm Form records by type).
 Partial Public Class JobHandler
 
     Private Const TABLE_WORKFLOW As String = "44"
@@ -50,8 +52,31 @@ Partial Public Class JobHandler
             Case "LoadPermissionByNodeIdAndType"
                 If P_(p, "nodeType") <> NODETYPE_WORKFLOW Then Return ListAnswer(Enumerable.Empty(Of XElement)())
                 Return ListAnswer(WorkflowPermissions(P_(p, "nodeId")))
+
+            ' ---- the Event Manager tab ----
+            Case "GetAllWorkflowSystemEvents"
+                Return ListAnswer(_Data.Records("WorkflowSystemEvent"))
+            Case "SaveWorkflowSystemEvent"
+                Dim link As XElement = FirstObject(P_(p, "workflowSystemEvent"))
+                Dim stored As XElement = SystemEventLink(CStr(link.Attribute("workflowId")), CStr(link.Attribute("systemEventId")))
+                If stored IsNot Nothing Then stored.Remove()
+                _Data.AddRecord(link)
+                Return String.Empty
+            Case "DeleteWorkflowSystemEvent"
+                Dim stored As XElement = SystemEventLink(P_(p, "workflowId"), P_(p, "systemEventId"))
+                If stored IsNot Nothing Then
+                    stored.Remove()
+                    _Data.Save()
+                End If
+                Return String.Empty
+            Case "MetaForm_FormLoadByType"
+                Return ListAnswer(_Data.Records("Form").Where(Function(r) CStr(r.Attribute("type")) = P_(p, "type")))
         End Select
         Return Nothing
+    End Function
+
+    Private Function SystemEventLink(ByVal workflowId As String, ByVal systemEventId As String) As XElement
+        Return _Data.Records("WorkflowSystemEvent").FirstOrDefault(Function(r) CStr(r.Attribute("workflowId")) = workflowId AndAlso CStr(r.Attribute("systemEventId")) = systemEventId)
     End Function
 
     Private Function RelatedTypes(ByVal workflowId As String, ByVal tableId As String) As IEnumerable(Of XElement)
