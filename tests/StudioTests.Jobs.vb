@@ -102,6 +102,24 @@ Partial Public Class StudioTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Migrating a published workflow: its ribbon job (StudioAreaManager.MigrateSelectedWorkflow) names 013's
+    ''' WPF DesignerWindow, which Mono cannot load. Its migration form is made as the job makes it and proposes
+    ''' a name not in use; once the designer has saved the new workflow, the job copies the permissions and
+    ''' related types to it.
+    ''' </summary>
+    <Fact>
+    Public Sub MigrationProposesAFreeNameAndCopiesPermissionsAndTypes()
+        Dim source = Global.GartaNia.Fundamentals.Model.Workflow.Workflow.LoadById(_provider, 1, False)
+        Dim taken = Global.GartaNia.Fundamentals.Model.Workflow.Workflow.Copy(_provider, 1, "Contract approval(migrated)")
+        Using form As New WorkflowMigrationForm(source)
+            Assert.Equal("Contract approval(migrated2)", form.WorkflowName)
+        End Using
+        Global.GartaNia.Fundamentals.Model.Workflow.Workflow.CopyPermissionAndTypes(_provider, source.WorkflowId, taken.WorkflowId, True, True)
+        Assert.Equal({1}, Global.GartaNia.Fundamentals.Model.Workflow.Workflow.LoadRelatedObjectTypeIds(_provider, taken.WorkflowId, TableId.Document))
+        Assert.Equal(2, Assert.Single(Global.GartaNia.Fundamentals.Model.Permission.AllowablePermission.LoadByNodeIdAndType(_provider, taken.WorkflowId, NodeType.WorkFlow)).RoleId)
+    End Sub
+
     ' ---- the Event Manager tab ----
 
     <Fact>

@@ -47,7 +47,7 @@ Partial Public Class JobHandler
                 _Data.Save()
                 Return String.Empty
             Case "WorkflowCopyPermissionAndTypes"
-                CopyPermissionsAndTypes(P_(p, "workflowId"), P_(p, "targetWorkflowId"), Boolean.Parse(P_(p, "copyPermissions")), Boolean.Parse(P_(p, "copyTypes")))
+                CopyPermissionsAndTypes(P_(p, "workflowId"), P_(p, "targetWorkflowId"), IsYes(P_(p, "copyPermissions")), IsYes(P_(p, "copyTypes")))
                 Return String.Empty
             Case "LoadPermissionByNodeIdAndType"
                 If P_(p, "nodeType") <> NODETYPE_WORKFLOW Then Return ListAnswer(Enumerable.Empty(Of XElement)())
@@ -73,6 +73,11 @@ Partial Public Class JobHandler
                 Return ListAnswer(_Data.Records("Form").Where(Function(r) CStr(r.Attribute("type")) = P_(p, "type")))
         End Select
         Return Nothing
+    End Function
+
+    ''' <summary>A flag as the request writes it (1 or True).</summary>
+    Private Shared Function IsYes(ByVal value As String) As Boolean
+        Return value = "1" OrElse String.Equals(value, "true", StringComparison.OrdinalIgnoreCase)
     End Function
 
     Private Function SystemEventLink(ByVal workflowId As String, ByVal systemEventId As String) As XElement
