@@ -155,6 +155,32 @@ Partial Public Class StudioTests
         Assert.Contains("conditionCell valueMember='2'", saved.Condition)
     End Sub
 
+    ' ---- the Monitor tab ----
+
+    <Fact>
+    Public Sub MonitorListsTheInstancesWithTheirStatesAndFiltersThem()
+        ' The web service's address, as the studio's start sets it.
+        Global.GartaNia.Workflow.ActivitiesV1.WebService.Shared.GartaNiaWebServerUrl = _url & "/GartaNia/GartaNiaWebServer/Service.asmx"
+        Dim listed As String = Nothing, counts As String = Nothing, completed As String = Nothing
+        InStudio(Sub(studio)
+                     studio.MainRibbonControl.SelectedRibbonTabItem = studio.MonitorRibbonTabItem
+                     Dim monitor = studio.MonitorArea
+                     studio.RefreshButtonItem.RaiseClick()
+                     listed = Instances(monitor)
+                     counts = String.Join(" /", monitor.InstanceDataGridViewX.ItemsInformationItemContainer.SubItems.Cast(Of DevComponents.DotNetBar.BaseItem)().Skip(1).Select(Function(label) label.Text))
+                     monitor.InstanceFilterControl.CurrentState = Global.GartaNia.Fundamentals.Enums.Workflow.WorkflowInstanceState.Completed
+                     Find(Of Button)(monitor.InstanceFilterControl, "SearchButtonX").PerformClick()
+                     completed = Instances(monitor)
+                 End Sub)
+        Assert.Equal("Floor plan Contract approval NotStarted, Lease agreement Contract approval Executing, Floor plan Invoice review Completed", listed)
+        Assert.Equal(" 1 @General_NotStarted / 1 @General_Running / 1 @General_TaskCompleted", counts)
+        Assert.Equal("Floor plan Invoice review Completed", completed)
+    End Sub
+
+    Private Shared Function Instances(monitor As InstanceAreaManager) As String
+        Return String.Join(", ", monitor.InstanceSearchResultItemList.Select(Function(item) item.WorkflowInstanceNode.Title & " " & item.WorkflowInstanceNode.WorkflowName & " " & item.WorkflowInstanceNode.State.ToString()))
+    End Function
+
     ' ---- the harmless mistakes: the studio's own messages ----
 
     <Fact>

@@ -172,6 +172,8 @@ Public Class InstanceAreaManager
 
       InstanceSearchResultItemList.Sort("InitiatedTitle", ComponentModel.ListSortDirection.Descending)
       InstanceDataGridViewX.BindingSource.DataSource = InstanceSearchResultItemList
+      ' The same list, refilled (it raises no change events): the grid takes its rows again.
+      InstanceDataGridViewX.BindingSource.ResetBindings(False)
 
       ' After a reload no row is selected, and the status bar counts are rebuilt from the new
       ' rows.

@@ -204,7 +204,7 @@ Public Class InstanceFilterControl
     End Sub
 
     Private Sub FillTableIdComboBoxEx()
-        For Each availableTableId In (New GartaNiaObjectItemPanel).AvailableTableIdList
+        For Each availableTableId In AvailableTableIdList
             Dim newItem As New DevComponents.Editors.ComboItem
             newItem.Image = CommonMethods.EnumToImage16x16(availableTableId)
             newItem.Text = CommonMethods.EnumToLabel(availableTableId)

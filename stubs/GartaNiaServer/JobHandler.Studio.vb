@@ -5,11 +5,17 @@
 ' permissions to another workflow, and the permissions given on a workflow (AllowableUserPermission
 ' records of table 44, the workflows' table, in the model's element form); for its Event Manager tab, the
 ' links of workflows to the system events that start them (WorkflowSystemEvent records: the workflow, the
-' event and the condition on the record's type) and the forms of a kind (MetaForm Form records by type).
+' event and the condition on the record's type) and the forms of a kind (MetaForm Form records by type);
+' for its Monitor tab, the workflow instances (WorkflowInstanceNode records) its filter asks for and the
+' tracking database's connection that the SOAP web service gives (RunSoapOperation).
 Partial Public Class JobHandler
 
     Private Const TABLE_WORKFLOW As String = "44"
     Private Const NODETYPE_WORKFLOW As String = "62"
+    Private Const TABLE_ALL As String = "34"
+    Private Const STATE_NOTSTARTED As String = "0"
+    Private Const STATE_INITIAL As String = "104"
+    Private Const STATE_ALL As String = "106"
 
     ''' <summary>
     ''' The Studio tab's jobs of RunJob's Select.
@@ -69,10 +75,40 @@ Partial Public Class JobHandler
                     _Data.Save()
                 End If
                 Return String.Empty
+            ' ---- the Monitor tab ----
+            Case "LoadAllWorkflowInstanceNodes"
+                Return ListAnswer(FilteredInstances(FirstObject(P_(p, "filter"))))
             Case "MetaForm_FormLoadByType"
                 Return ListAnswer(_Data.Records("Form").Where(Function(r) CStr(r.Attribute("type")) = P_(p, "type")))
         End Select
         Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' The SOAP web service's operations that the studio calls (Program.WriteSoap): the tracking
+    ''' database's connection (the data's TrackingDatabase record; none here, as SQL Server can't be had).
+    ''' Nothing for an operation not served.
+    ''' </summary>
+    Public Function RunSoapOperation(ByVal operation As String) As String
+        Select Case operation
+            Case "GetPersistanceDBConnectionString"
+                Dim tracking As XElement = _Data.Records("TrackingDatabase").FirstOrDefault()
+                Return If(tracking Is Nothing, String.Empty, CStr(tracking.Attribute("connectionString")))
+        End Select
+        Return Nothing
+    End Function
+
+    ''' <summary>
+    ''' The instances the monitor's filter (WorkflowInstanceFilter2_8) asks for: of its record table
+    ''' (All: any), its workflow (none chosen: any) and its state (All: any; Initial: not started).
+    ''' </summary>
+    Private Function FilteredInstances(ByVal filter As XElement) As IEnumerable(Of XElement)
+        Dim tableId As String = CStr(filter.Attribute("tableId")), workflowId As Integer = CInt(filter.Attribute("workflowId"))
+        Dim state As String = CStr(filter.Attribute("workflowInstanceState"))
+        If state = STATE_INITIAL Then state = STATE_NOTSTARTED
+        Return _Data.Records("WorkflowInstanceNode").Where(Function(r) (tableId = TABLE_ALL OrElse CStr(r.Attribute("tableId")) = tableId) AndAlso
+                                                                (workflowId <= 0 OrElse CStr(r.Attribute("workflowId")) = workflowId.ToString()) AndAlso
+                                                                (state = STATE_ALL OrElse CStr(r.Attribute("state")) = state)).ToList()
     End Function
 
     ''' <summary>A flag as the request writes it (1 or True).</summary>

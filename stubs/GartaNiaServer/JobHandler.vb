@@ -231,10 +231,10 @@ Partial Public Class JobHandler
                  "SaveLinkedPicture", "SaveThumbLinkedPicture", "DeleteLinkedPictureByRecordId"
                 Return RunAdministrationJob(name, p, caller)
 
-            ' ---- the Workflow Studio: names, copies, deletion, related types, permissions; the event manager's links (JobHandler.Studio.vb) ----
+            ' ---- the Workflow Studio: names, copies, deletion, related types, permissions; event links; instances (JobHandler.Studio.vb) ----
             Case "Workflow_CheckName", "Workflow_Copy", "Workflow_Disable", "Workflow_Delete", "Workflow_LoadRelatedObjectTypeIds",
                  "Workflow_SaveRelatedObjectTypeIds", "WorkflowCopyPermissionAndTypes", "LoadPermissionByNodeIdAndType",
-                 "GetAllWorkflowSystemEvents", "SaveWorkflowSystemEvent", "DeleteWorkflowSystemEvent", "MetaForm_FormLoadByType"
+                 "GetAllWorkflowSystemEvents", "SaveWorkflowSystemEvent", "DeleteWorkflowSystemEvent", "MetaForm_FormLoadByType", "LoadAllWorkflowInstanceNodes"
                 Return RunStudioJob(name, p, caller)
 
             ' ---- what the user may do on a record (JobHandler.Permission.vb) ----

@@ -100,6 +100,11 @@ Module Program
         Using reader As New StreamReader(context.Request.InputStream, Encoding.UTF8)
             bodyText = reader.ReadToEnd()
         End Using
+        Dim soapAction As String = context.Request.Headers("SOAPAction")
+        If Not String.IsNullOrEmpty(soapAction) Then
+            WriteSoap(context.Response, soapAction.Trim(ControlChars.Quote), handler)
+            Return
+        End If
         Dim body As JObject = If(String.IsNullOrWhiteSpace(bodyText), New JObject(), JObject.Parse(bodyText))
 
         Select Case method
@@ -122,6 +127,28 @@ Module Program
                 Console.WriteLine("UNKNOWN METHOD {0}", method)
                 WriteJson(context.Response, 404, New JObject(New JProperty("Message", "No web service found at " & method)))
         End Select
+    End Sub
+
+    ''' <summary>
+    ''' A call of the SOAP web service (010's proxy), its operation the last part of the action: the
+    ''' operation's result in the document/literal answer the proxy reads; an operation not served is a
+    ''' SOAP fault.
+    ''' </summary>
+    Private Sub WriteSoap(ByVal response As HttpListenerResponse, ByVal action As String, ByVal handler As JobHandler)
+        Dim ns As XNamespace = action.Substring(0, action.LastIndexOf("/"c))
+        Dim operation As String = action.Substring(action.LastIndexOf("/"c) + 1)
+        Dim soap As XNamespace = "http://schemas.xmlsoap.org/soap/envelope/"
+        Dim result As String = handler.RunSoapOperation(operation)
+        Console.WriteLine("SOAP {0} -> {1}", operation, If(result Is Nothing, "not served", "answered"))
+        Dim content As XElement = If(result Is Nothing,
+            New XElement(soap + "Fault", New XElement("faultcode", "soap:Client"), New XElement("faultstring", "No operation " & operation)),
+            New XElement(ns + (operation & "Response"), New XElement(ns + (operation & "Result"), result)))
+        Dim bytes As Byte() = Encoding.UTF8.GetBytes(New XElement(soap + "Envelope", New XAttribute(XNamespace.Xmlns + "soap", soap.NamespaceName), New XElement(soap + "Body", content)).ToString(SaveOptions.DisableFormatting))
+        response.StatusCode = If(result Is Nothing, 500, 200)
+        response.ContentType = "text/xml; charset=utf-8"
+        response.ContentLength64 = bytes.Length
+        response.OutputStream.Write(bytes, 0, bytes.Length)
+        response.OutputStream.Close()
     End Sub
 
     Private Sub WriteJson(ByVal response As HttpListenerResponse, ByVal status As Integer, ByVal value As JObject)
