@@ -177,6 +177,33 @@ Partial Public Class StudioTests
         Assert.Equal("Floor plan Invoice review Completed", completed)
     End Sub
 
+    <Fact>
+    Public Sub MonitorAbortsANotStartedInstanceAndStartsAndStopsPolling()
+        Global.GartaNia.Workflow.ActivitiesV1.WebService.Shared.GartaNiaWebServerUrl = _url & "/GartaNia/GartaNiaWebServer/Service.asmx"
+        Dim aborted As String = Nothing, polling As Boolean, stopped As Boolean
+        InStudio(Sub(studio)
+                     studio.MainRibbonControl.SelectedRibbonTabItem = studio.MonitorRibbonTabItem
+                     Dim monitor = studio.MonitorArea
+                     studio.RefreshButtonItem.RaiseClick()
+                     Dim grid = monitor.InstanceDataGridViewX.CustomDataGridViewX
+                     Dim row = grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) DirectCast(r.DataBoundItem, InstanceSearchResultItem).WorkflowInstanceNode.WorkflowInstanceId = 3)
+                     grid.CurrentCell = row.Cells.Cast(Of DataGridViewCell)().First(Function(c) c.Visible)
+                     row.Selected = True
+                     Assert.True(studio.MonitorAbortButtonItem.Enabled)
+                     ' Not started: aborted without a question, the list loaded again.
+                     studio.MonitorAbortButtonItem.RaiseClick()
+                     aborted = Instances(monitor)
+                     studio.StartButtonItem.RaiseClick()
+                     polling = studio.Timer.Enabled AndAlso studio.StopButtonItem.Enabled AndAlso Not studio.StartButtonItem.Enabled
+                     studio.StopButtonItem.RaiseClick()
+                     stopped = Not studio.Timer.Enabled AndAlso studio.StartButtonItem.Enabled
+                 End Sub)
+        Assert.Contains("Floor plan Contract approval Aborted", aborted)
+        Assert.Equal("@General_AbortedManually", Global.GartaNia.Fundamentals.Model.Workflow.WorkflowInstance.LoadById(_provider, 3).LastError)
+        Assert.True(polling)
+        Assert.True(stopped)
+    End Sub
+
     Private Shared Function Instances(monitor As InstanceAreaManager) As String
         Return String.Join(", ", monitor.InstanceSearchResultItemList.Select(Function(item) item.WorkflowInstanceNode.Title & " " & item.WorkflowInstanceNode.WorkflowName & " " & item.WorkflowInstanceNode.State.ToString()))
     End Function

@@ -6,7 +6,8 @@
 ' records of table 44, the workflows' table, in the model's element form); for its Event Manager tab, the
 ' links of workflows to the system events that start them (WorkflowSystemEvent records: the workflow, the
 ' event and the condition on the record's type) and the forms of a kind (MetaForm Form records by type);
-' for its Monitor tab, the workflow instances (WorkflowInstanceNode records) its filter asks for and the
+' for its Monitor tab, the workflow instances (WorkflowInstanceNode records) its filter asks for, one
+' instance in the WorkflowInstance form and what aborting it saves, and the
 ' tracking database's connection that the SOAP web service gives (RunSoapOperation).
 Partial Public Class JobHandler
 
@@ -78,6 +79,10 @@ Partial Public Class JobHandler
             ' ---- the Monitor tab ----
             Case "LoadAllWorkflowInstanceNodes"
                 Return ListAnswer(FilteredInstances(FirstObject(P_(p, "filter"))))
+            Case "GetWorkflowInstanceById"
+                Return ObjectAnswer(InstanceOf(_Data.FindRecord("WorkflowInstanceNode", "workflowInstanceId", P_(p, "id"))))
+            Case "SaveWorkflowInstance"
+                Return SaveInstance(FirstObject(P_(p, "workflowInstance")))
             Case "MetaForm_FormLoadByType"
                 Return ListAnswer(_Data.Records("Form").Where(Function(r) CStr(r.Attribute("type")) = P_(p, "type")))
         End Select
@@ -109,6 +114,37 @@ Partial Public Class JobHandler
         Return _Data.Records("WorkflowInstanceNode").Where(Function(r) (tableId = TABLE_ALL OrElse CStr(r.Attribute("tableId")) = tableId) AndAlso
                                                                 (workflowId <= 0 OrElse CStr(r.Attribute("workflowId")) = workflowId.ToString()) AndAlso
                                                                 (state = STATE_ALL OrElse CStr(r.Attribute("state")) = state)).ToList()
+    End Function
+
+    ''' <summary>
+    ''' An instance in the model's WorkflowInstance form, made from its WorkflowInstanceNode record.
+    ''' </summary>
+    Private Function InstanceOf(ByVal node As XElement) As XElement
+        If node Is Nothing Then Return Nothing
+        Dim workflow As XElement = _Data.FindRecord("Workflow", "workflowId", CStr(node.Attribute("workflowId")))
+        Dim version As XElement = VersionsOf(CStr(node.Attribute("workflowId"))).FirstOrDefault(Function(v) CStr(v.Attribute("version")) = CStr(node.Attribute("workflowVersion")))
+        Return New XElement("WorkflowInstance",
+                            New XAttribute("WorkflowInstanceId", CStr(node.Attribute("workflowInstanceId"))),
+                            {"workflowId", "tableId", "recordId", "workflowName", "workflowVersion", "workflowInstance", "started", "completed", "state", "lastError"}.Select(Function(name) New XAttribute(name, CStr(node.Attribute(name)))),
+                            {"Initiated", "InitiatedBy", "InitiatedBy_Name", "InitiatedBy_DisplayName"}.Select(Function(name) New XAttribute(Char.ToLowerInvariant(name(0)) & name.Substring(1), CStr(node.Attribute(name)))),
+                            New XAttribute("workflowVersionId", If(version Is Nothing, "0", CStr(version.Attribute("workflowVersionId")))),
+                            New XAttribute("deleted", If(CStr(node.Attribute("deleted")), "0")),
+                            New XAttribute("isNewWorkflow", If(workflow Is Nothing, "0", CStr(workflow.Attribute("isNewWorkflow")))))
+    End Function
+
+    ''' <summary>
+    ''' What the monitor changes on an instance (its state, error, completion, deletion) kept on its
+    ''' WorkflowInstanceNode record; the answer is its id.
+    ''' </summary>
+    Private Function SaveInstance(ByVal instance As XElement) As String
+        Dim id As String = CStr(instance.Attribute("WorkflowInstanceId"))
+        Dim node As XElement = _Data.FindRecord("WorkflowInstanceNode", "workflowInstanceId", id)
+        If node Is Nothing Then Throw New ArgumentException(String.Format("WorkflowInstance {0} does not exist.", id), "workflowInstance")
+        For Each name In {"state", "lastError", "completed", "deleted"}
+            node.SetAttributeValue(name, CStr(instance.Attribute(name)))
+        Next
+        _Data.Save()
+        Return id
     End Function
 
     ''' <summary>A flag as the request writes it (1 or True).</summary>
