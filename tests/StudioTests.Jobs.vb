@@ -185,10 +185,7 @@ Partial Public Class StudioTests
                      studio.MainRibbonControl.SelectedRibbonTabItem = studio.MonitorRibbonTabItem
                      Dim monitor = studio.MonitorArea
                      studio.RefreshButtonItem.RaiseClick()
-                     Dim grid = monitor.InstanceDataGridViewX.CustomDataGridViewX
-                     Dim row = grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) DirectCast(r.DataBoundItem, InstanceSearchResultItem).WorkflowInstanceNode.WorkflowInstanceId = 3)
-                     grid.CurrentCell = row.Cells.Cast(Of DataGridViewCell)().First(Function(c) c.Visible)
-                     row.Selected = True
+                     SelectInstance(monitor, 3)
                      Assert.True(studio.MonitorAbortButtonItem.Enabled)
                      ' Not started: aborted without a question, the list loaded again.
                      studio.MonitorAbortButtonItem.RaiseClick()
@@ -202,6 +199,48 @@ Partial Public Class StudioTests
         Assert.Equal("@General_AbortedManually", Global.GartaNia.Fundamentals.Model.Workflow.WorkflowInstance.LoadById(_provider, 3).LastError)
         Assert.True(polling)
         Assert.True(stopped)
+    End Sub
+
+    <Fact>
+    Public Sub MonitorShowsAnInstancesEventsToBeSentAndError()
+        Global.GartaNia.Workflow.ActivitiesV1.WebService.Shared.GartaNiaWebServerUrl = _url & "/GartaNia/GartaNiaWebServer/Service.asmx"
+        Dim events As String = Nothing, allEvents As String = Nothing, shownError As String = Nothing, tracking As String = Nothing
+        InStudio(Sub(studio)
+                     studio.MainRibbonControl.SelectedRibbonTabItem = studio.MonitorRibbonTabItem
+                     Dim monitor = studio.MonitorArea
+                     studio.RefreshButtonItem.RaiseClick()
+                     SelectInstance(monitor, 1)
+                     Dim eventsOf = Function(dialog As Form) String.Join(", ", Find(Of DataGridView)(dialog, "EventsGrid").Rows.Cast(Of DataGridViewRow)().
+                                                                              Select(Function(row) CStr(row.Cells("EventNumberColumn").Value) & " " & CStr(row.Cells("EventWfInstanceColumn").Value)))
+                     WhenShown("EventsToBeSentForm", Sub(dialog)
+                                                         events = eventsOf(dialog)
+                                                         dialog.Close()
+                                                     End Sub)
+                     studio.MonitorEventsToBeSentButtonItem.RaiseClick()
+                     WhenShown("EventsToBeSentForm", Sub(dialog)
+                                                         allEvents = eventsOf(dialog)
+                                                         dialog.Close()
+                                                     End Sub)
+                     studio.MonitorEventsToBeSentAllButtonItem.RaiseClick()
+                     WhenShown("ErrorForm", Sub(dialog)
+                                                shownError = FindOf(Of TextBox)(dialog).Text
+                                                dialog.Close()
+                                            End Sub)
+                     studio.MonitorErrorButtonItem.RaiseClick()
+                     ' Tracking info can be asked for; its job (ShowTrackingInformation) names 013's WPF window, which Mono cannot load.
+                     tracking = studio.MonitorTrackingInfoButtonItem.Enabled.ToString()
+                 End Sub)
+        Assert.Equal("1 6f1c2a50-0000-4000-8000-0000000c0001", events)
+        Assert.Equal(events, allEvents)
+        Assert.Equal("The approver 7 is no user.", shownError)
+        Assert.Equal("True", tracking)
+    End Sub
+
+    Private Shared Sub SelectInstance(monitor As InstanceAreaManager, id As Integer)
+        Dim grid = monitor.InstanceDataGridViewX.CustomDataGridViewX
+        Dim row = grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) DirectCast(r.DataBoundItem, InstanceSearchResultItem).WorkflowInstanceNode.WorkflowInstanceId = id)
+        grid.CurrentCell = row.Cells.Cast(Of DataGridViewCell)().First(Function(c) c.Visible)
+        row.Selected = True
     End Sub
 
     Private Shared Function Instances(monitor As InstanceAreaManager) As String

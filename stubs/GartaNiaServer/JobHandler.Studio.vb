@@ -7,7 +7,8 @@
 ' links of workflows to the system events that start them (WorkflowSystemEvent records: the workflow, the
 ' event and the condition on the record's type) and the forms of a kind (MetaForm Form records by type);
 ' for its Monitor tab, the workflow instances (WorkflowInstanceNode records) its filter asks for, one
-' instance in the WorkflowInstance form and what aborting it saves, and the
+' instance in the WorkflowInstance form and what aborting it saves, the events waiting to be sent to
+' instances (WorkflowSendEvent records, by the instance's GUID), and the
 ' tracking database's connection that the SOAP web service gives (RunSoapOperation).
 Partial Public Class JobHandler
 
@@ -83,6 +84,11 @@ Partial Public Class JobHandler
                 Return ObjectAnswer(InstanceOf(_Data.FindRecord("WorkflowInstanceNode", "workflowInstanceId", P_(p, "id"))))
             Case "SaveWorkflowInstance"
                 Return SaveInstance(FirstObject(P_(p, "workflowInstance")))
+            Case "GetWorkflowSendEventList"
+                Return ListAnswer(_Data.Records("WorkflowSendEvent"))
+            Case "GetSendEventsByInstanceId"
+                Dim node As XElement = _Data.FindRecord("WorkflowInstanceNode", "workflowInstanceId", P_(p, "instanceid"))
+                Return ListAnswer(_Data.Records("WorkflowSendEvent").Where(Function(r) node IsNot Nothing AndAlso CStr(r.Attribute("workflowInstance")) = CStr(node.Attribute("workflowInstance"))))
             Case "MetaForm_FormLoadByType"
                 Return ListAnswer(_Data.Records("Form").Where(Function(r) CStr(r.Attribute("type")) = P_(p, "type")))
         End Select
