@@ -3,12 +3,12 @@ Imports System.Windows.Forms
 Imports GartaNia.Fundamentals.Enums
 Imports GartaNia.Workflow.Studio
 
-' The Studio tab's jobs, each from its ribbon button in the studio's main window behind its licence
-' checks (StudioTests.InStudio), the dialogs they open answered as a user would (WhenShown), what they
-' saved read again from the stand-in.
+' The jobs of the Studio, Event Manager and Monitor tabs, each from its ribbon button in the studio's main
+' window behind its licence checks (StudioTests.InStudio), the dialogs they open answered as a user would
+' (WhenShown), what they saved read again from the stand-in.
 Partial Public Class StudioTests
 
-    ' ---- the Studio tab's jobs ----
+    ' ---- the Studio tab ----
 
     <Fact>
     Public Sub CopyEditPropertiesAndDeleteFromTheRibbon()
