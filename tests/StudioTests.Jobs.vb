@@ -63,7 +63,7 @@ Partial Public Class StudioTests
                      WhenShown("MultipleItemsSelectionDialog`1", Sub(dialog)
                                                                      Dim types = FindOf(Of CheckedListBox)(dialog)
                                                                      related = String.Join(", ", types.CheckedItems.Cast(Of String)())
-                                                                     types.SetItemChecked(types.Items.IndexOf("Contract"), True)
+                                                                     types.SetItemChecked(types.Items.IndexOf("General document"), False)
                                                                      DirectCast(dialog.AcceptButton, Button).PerformClick()
                                                                  End Sub)
                      studio.ManageRelatedTypesButtonItem.RaiseClick()
@@ -71,7 +71,7 @@ Partial Public Class StudioTests
         Assert.Equal("Demo User Workflow designer", permissions)
         ' The dialog shows the type related before checked.
         Assert.Equal("General document", related)
-        Assert.Equal({1, 2}, Global.GartaNia.Fundamentals.Model.Workflow.Workflow.LoadRelatedObjectTypeIds(_provider, 1, TableId.Document))
+        Assert.Empty(Global.GartaNia.Fundamentals.Model.Workflow.Workflow.LoadRelatedObjectTypeIds(_provider, 1, TableId.Document))
     End Sub
 
     <Fact>
@@ -135,11 +135,12 @@ Partial Public Class StudioTests
                      Item(events, "Document created").Selected = True
                      Item(workflows, "Invoice review").Selected = True
                      before = Checked(workflows) & " / " & Checked(types)
-                     ' Changing a contract starts it too: the link checked, then every type but the contract unchecked.
+                     ' Changing a general document starts it too: the link checked (for all types), then only that type.
                      Item(events, "Document changed").Selected = True
                      Item(workflows, "Invoice review").Selected = True
                      Item(workflows, "Invoice review").Checked = True
-                     Item(types, "General document").Checked = False
+                     types.Items(0).Checked = False
+                     Item(types, "General document").Checked = True
                      Assert.True(studio.EventManagerSaveButtonItem.Enabled)
                      studio.EventManagerSaveButtonItem.RaiseClick()
                      ' Refresh: the links as the server gives them back.
@@ -149,10 +150,10 @@ Partial Public Class StudioTests
                      after = Checked(workflows) & " / " & Checked(types)
                  End Sub)
         Assert.Equal("Invoice review / General document", before)
-        Assert.Equal("Invoice review / Contract", after)
+        Assert.Equal("Invoice review / General document", after)
         Dim saved = Global.GartaNia.Fundamentals.Model.Workflow.WorkflowSystemEvent.LoadAll(_provider).Single(Function(link) link.SystemEventId = 2)
         Assert.Equal(2, saved.WorkflowId)
-        Assert.Contains("conditionCell valueMember='2'", saved.Condition)
+        Assert.Contains("conditionCell valueMember='1'", saved.Condition)
     End Sub
 
     ' ---- the Monitor tab ----
