@@ -179,7 +179,7 @@ Partial Public Class StudioTests
     End Sub
 
     <Fact>
-    Public Sub MonitorAbortsANotStartedInstanceAndStartsAndStopsPolling()
+    Public Sub MonitorAbortsInstancesAndStartsAndStopsPolling()
         Global.GartaNia.Workflow.ActivitiesV1.WebService.Shared.GartaNiaWebServerUrl = _url & "/GartaNia/GartaNiaWebServer/Service.asmx"
         Dim aborted As String = Nothing, polling As Boolean, stopped As Boolean
         InStudio(Sub(studio)
@@ -191,6 +191,10 @@ Partial Public Class StudioTests
                      ' Not started: aborted without a question, the list loaded again.
                      studio.MonitorAbortButtonItem.RaiseClick()
                      aborted = Instances(monitor)
+                     ' A running one: asked first, then its abort is queued as an event to be sent to it.
+                     SelectInstance(monitor, 1)
+                     WhenShown("MessageBoxForm", Sub(box) ClickButton(box, "Yes"))
+                     studio.MonitorAbortButtonItem.RaiseClick()
                      studio.StartButtonItem.RaiseClick()
                      polling = studio.Timer.Enabled AndAlso studio.StopButtonItem.Enabled AndAlso Not studio.StartButtonItem.Enabled
                      studio.StopButtonItem.RaiseClick()
@@ -198,6 +202,8 @@ Partial Public Class StudioTests
                  End Sub)
         Assert.Contains("Floor plan Contract approval Aborted", aborted)
         Assert.Equal("@General_AbortedManually", Global.GartaNia.Fundamentals.Model.Workflow.WorkflowInstance.LoadById(_provider, 3).LastError)
+        Assert.Equal({1, Global.GartaNia.Fundamentals.Model.Workflow.WorkflowInstance.CONST_SYSTEM_EVENT_NUMBER_ABORT_WORKFLOW},
+                     Global.GartaNia.Fundamentals.Model.Workflow.WorkflowSendEvent.LoadByInstanceId(_provider, 1).Select(Function(e) e.EventNumber).ToArray())
         Assert.True(polling)
         Assert.True(stopped)
     End Sub

@@ -8,7 +8,7 @@
 ' event and the condition on the record's type) and the forms of a kind (MetaForm Form records by type);
 ' for its Monitor tab, the workflow instances (WorkflowInstanceNode records) its filter asks for, one
 ' instance in the WorkflowInstance form and what aborting it saves, the events waiting to be sent to
-' instances (WorkflowSendEvent records, by the instance's GUID), and the
+' instances (WorkflowSendEvent records, by the instance's GUID; an abort is queued as one), and the
 ' tracking database's connection that the SOAP web service gives (RunSoapOperation).
 Partial Public Class JobHandler
 
@@ -79,7 +79,12 @@ Partial Public Class JobHandler
                 Return String.Empty
             ' ---- the Monitor tab ----
             Case "LoadAllWorkflowInstanceNodes"
-                Return ListAnswer(FilteredInstances(FirstObject(P_(p, "filter"))))
+                ' Each with the number of events waiting to be sent to it.
+                Return ListAnswer(FilteredInstances(FirstObject(P_(p, "filter"))).Select(Function(node)
+                                                                                          Dim counted As New XElement(node)
+                                                                                          counted.SetAttributeValue("eventCount", _Data.Records("WorkflowSendEvent").Count(Function(r) CStr(r.Attribute("workflowInstance")) = CStr(node.Attribute("workflowInstance"))))
+                                                                                          Return counted
+                                                                                      End Function))
             Case "GetWorkflowInstanceById"
                 Return ObjectAnswer(InstanceOf(_Data.FindRecord("WorkflowInstanceNode", "workflowInstanceId", P_(p, "id"))))
             Case "SaveWorkflowInstance"
@@ -89,6 +94,11 @@ Partial Public Class JobHandler
             Case "GetSendEventsByInstanceId"
                 Dim node As XElement = _Data.FindRecord("WorkflowInstanceNode", "workflowInstanceId", P_(p, "instanceid"))
                 Return ListAnswer(_Data.Records("WorkflowSendEvent").Where(Function(r) node IsNot Nothing AndAlso CStr(r.Attribute("workflowInstance")) = CStr(node.Attribute("workflowInstance"))))
+            Case "AddEventToWorkflowSendEventQueue"
+                Dim queued As New XElement("WorkflowSendEvent", New XAttribute("workflowSendEventId", 0), New XAttribute("workflowInstance", P_(p, "workflowInstance")),
+                                           New XAttribute("eventNumber", P_(p, "eventNumber")), New XAttribute("lastError", String.Empty),
+                                           New XAttribute("approverId", P_(p, "approverId")), New XAttribute("approverName", P_(p, "approverName")))
+                Return StoreRecord(queued, "workflowSendEventId").ToString()
             Case "MetaForm_FormLoadByType"
                 Return ListAnswer(_Data.Records("Form").Where(Function(r) CStr(r.Attribute("type")) = P_(p, "type")))
         End Select

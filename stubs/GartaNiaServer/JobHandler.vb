@@ -234,7 +234,7 @@ Partial Public Class JobHandler
             ' ---- the Workflow Studio: names, copies, deletion, related types, permissions; event links; instances (JobHandler.Studio.vb) ----
             Case "Workflow_CheckName", "Workflow_Copy", "Workflow_Disable", "Workflow_Delete", "Workflow_LoadRelatedObjectTypeIds",
                  "Workflow_SaveRelatedObjectTypeIds", "WorkflowCopyPermissionAndTypes", "LoadPermissionByNodeIdAndType",
-                 "GetAllWorkflowSystemEvents", "SaveWorkflowSystemEvent", "DeleteWorkflowSystemEvent", "MetaForm_FormLoadByType", "LoadAllWorkflowInstanceNodes", "GetWorkflowInstanceById", "SaveWorkflowInstance", "GetWorkflowSendEventList", "GetSendEventsByInstanceId"
+                 "GetAllWorkflowSystemEvents", "SaveWorkflowSystemEvent", "DeleteWorkflowSystemEvent", "MetaForm_FormLoadByType", "LoadAllWorkflowInstanceNodes", "GetWorkflowInstanceById", "SaveWorkflowInstance", "GetWorkflowSendEventList", "GetSendEventsByInstanceId", "AddEventToWorkflowSendEventQueue"
                 Return RunStudioJob(name, p, caller)
 
             ' ---- what the user may do on a record (JobHandler.Permission.vb) ----
