@@ -156,6 +156,28 @@ Partial Public Class StudioTests
         Assert.Contains("conditionCell valueMember='1'", saved.Condition)
     End Sub
 
+    <Fact>
+    Public Sub EventManagerUndoDiscardsAnUnsavedLink()
+        Dim undone As String = Nothing, saveEnabled As Boolean = True
+        InStudio(Sub(studio)
+                     studio.MainRibbonControl.SelectedRibbonTabItem = studio.EventManagerRibbonTabItem
+                     Dim references = studio.EventManagerAreaManager.EventWorkflowReferences
+                     Dim events = DirectCast(Member(references, "SystemEventsListView"), ListView)
+                     Dim workflows = DirectCast(Member(references, "WorkflowsListView"), ListView)
+                     Item(events, "Document changed").Selected = True
+                     Item(workflows, "Invoice review").Selected = True
+                     Item(workflows, "Invoice review").Checked = True
+                     ' The refresh button is Undo while there are changes.
+                     studio.EventManagerUndoButtonItem.RaiseClick()
+                     saveEnabled = studio.EventManagerSaveButtonItem.Enabled
+                     Item(events, "Document changed").Selected = True
+                     undone = Checked(workflows)
+                 End Sub)
+        Assert.Equal("", undone)
+        Assert.False(saveEnabled)
+        Assert.DoesNotContain(Global.GartaNia.Fundamentals.Model.Workflow.WorkflowSystemEvent.LoadAll(_provider), Function(link) link.SystemEventId = 2)
+    End Sub
+
     ' ---- the Monitor tab ----
 
     <Fact>
