@@ -20,7 +20,7 @@ Partial Public Class JobHandler
     Private Const STATE_ALL As String = "106"
 
     ''' <summary>
-    ''' The Studio tab's jobs of RunJob's Select.
+    ''' The Workflow Studio's jobs of RunJob's Select.
     ''' </summary>
     Private Function RunStudioJob(ByVal name As String, ByVal p As Dictionary(Of String, String), ByVal caller As CallContext) As String
         Select Case name
@@ -77,12 +77,15 @@ Partial Public Class JobHandler
                     _Data.Save()
                 End If
                 Return String.Empty
+            Case "MetaForm_FormLoadByType"
+                Return ListAnswer(_Data.Records("Form").Where(Function(r) CStr(r.Attribute("type")) = P_(p, "type")))
+
             ' ---- the Monitor tab ----
             Case "LoadAllWorkflowInstanceNodes"
                 ' Each with the number of events waiting to be sent to it.
                 Return ListAnswer(FilteredInstances(FirstObject(P_(p, "filter"))).Select(Function(node)
                                                                                           Dim counted As New XElement(node)
-                                                                                          counted.SetAttributeValue("eventCount", _Data.Records("WorkflowSendEvent").Count(Function(r) CStr(r.Attribute("workflowInstance")) = CStr(node.Attribute("workflowInstance"))))
+                                                                                          counted.SetAttributeValue("eventCount", EventsToBeSent(node).Count())
                                                                                           Return counted
                                                                                       End Function))
             Case "GetWorkflowInstanceById"
@@ -92,15 +95,12 @@ Partial Public Class JobHandler
             Case "GetWorkflowSendEventList"
                 Return ListAnswer(_Data.Records("WorkflowSendEvent"))
             Case "GetSendEventsByInstanceId"
-                Dim node As XElement = _Data.FindRecord("WorkflowInstanceNode", "workflowInstanceId", P_(p, "instanceid"))
-                Return ListAnswer(_Data.Records("WorkflowSendEvent").Where(Function(r) node IsNot Nothing AndAlso CStr(r.Attribute("workflowInstance")) = CStr(node.Attribute("workflowInstance"))))
+                Return ListAnswer(EventsToBeSent(_Data.FindRecord("WorkflowInstanceNode", "workflowInstanceId", P_(p, "instanceid"))))
             Case "AddEventToWorkflowSendEventQueue"
                 Dim queued As New XElement("WorkflowSendEvent", New XAttribute("workflowSendEventId", 0), New XAttribute("workflowInstance", P_(p, "workflowInstance")),
                                            New XAttribute("eventNumber", P_(p, "eventNumber")), New XAttribute("lastError", String.Empty),
                                            New XAttribute("approverId", P_(p, "approverId")), New XAttribute("approverName", P_(p, "approverName")))
                 Return StoreRecord(queued, "workflowSendEventId").ToString()
-            Case "MetaForm_FormLoadByType"
-                Return ListAnswer(_Data.Records("Form").Where(Function(r) CStr(r.Attribute("type")) = P_(p, "type")))
         End Select
         Return Nothing
     End Function
@@ -166,6 +166,12 @@ Partial Public Class JobHandler
     ''' <summary>A flag as the request writes it (1 or True).</summary>
     Private Shared Function IsYes(ByVal value As String) As Boolean
         Return value = "1" OrElse String.Equals(value, "true", StringComparison.OrdinalIgnoreCase)
+    End Function
+
+    ''' <summary>The events waiting to be sent to the instance (none for no instance).</summary>
+    Private Function EventsToBeSent(ByVal node As XElement) As IEnumerable(Of XElement)
+        If node Is Nothing Then Return Enumerable.Empty(Of XElement)()
+        Return _Data.Records("WorkflowSendEvent").Where(Function(r) CStr(r.Attribute("workflowInstance")) = CStr(node.Attribute("workflowInstance"))).ToList()
     End Function
 
     Private Function SystemEventLink(ByVal workflowId As String, ByVal systemEventId As String) As XElement
