@@ -4,12 +4,36 @@ Imports GartaNia.Fundamentals.Model
 ' 003 GartaNiaClientCommon: the archiving report that follows an e-mail import.
 Public Class ClientCommonTests
 
+    ''' <summary>
+    ''' The archiving report lists its items behind the Aspose check, printed by the logged-in user
+    ''' (the client's provider, against the server stand-in); with no items it writes nothing.
+    ''' </summary>
     <Fact>
-    Public Sub ArchivingReportNeedsItemsAndStopsAtThePdfLicence()
+    Public Sub ArchivingReportNeedsItemsAndListsThemBehindTheAsposeCheck()
         Dim folder = IO.Path.GetTempPath()
         Assert.Equal("", New EmailArchivingReport(New GartaNiaObjectList(Of EmailArchivingItemProxy)).Generate(folder, Nothing, True))
-        Dim items As New GartaNiaObjectList(Of EmailArchivingItemProxy) From {New EmailArchivingItemProxy With {.MailDisplayText = "Offer", .ErrorText = ""}}
-        Assert.Throws(Of IO.FileNotFoundException)(Function() New EmailArchivingReport(items).Generate(folder, Nothing, True))
+        Dim items As New GartaNiaObjectList(Of EmailArchivingItemProxy) From {New EmailArchivingItemProxy With {.MailDisplayText = "Offer", .ErrorText = "Locked"}}
+        Dim port = ServerStandIn.FreePort()
+        Dim server = ServerStandIn.Start(port, ServerStandIn.CopyData())
+        Dim contexts = {Global.GartaNia.ApplicationContext.CurrentWebServer, Global.GartaNia.ApplicationContext.CurrentCustomWebServer}
+        Dim clientProvider = GartaNia.Client.Common.MyApplication.Provider
+        Try
+            Global.GartaNia.ApplicationContext.CreateWebServerApplicationContext("http://127.0.0.1:" & port, "http://127.0.0.1:" & port)
+            Dim provider = Providers.WebService.Provider.Create(Session.WebServiceSession.Create())
+            Users.User.LoadByPassword(provider, "demo", "demo", "")
+            GartaNia.Client.Common.MyApplication.Provider = provider
+            OfficeFilesTests.BehindTheAsposeCheck(
+                Sub()
+                    Dim text = String.Join(" ", OfficeFilesTests.PdfPages(New EmailArchivingReport(items).Generate(folder, Nothing, True)))
+                    Assert.Contains("Offer", text)
+                    Assert.Contains("Locked", text)
+                End Sub)
+        Finally
+            Global.GartaNia.ApplicationContext.CurrentWebServer = contexts(0)
+            Global.GartaNia.ApplicationContext.CurrentCustomWebServer = contexts(1)
+            GartaNia.Client.Common.MyApplication.Provider = clientProvider
+            server.Kill()
+        End Try
     End Sub
 
     <Fact>
@@ -37,20 +61,18 @@ Public Class ClientCommonTests
     End Sub
 
     <Fact>
-    Public Sub ComposesTheTwoPdfAttachmentsOfAnOutlookMailIntoOnePdf()
+    Public Sub ComposesAWordAndAPdfAttachmentOfAnOutlookMailIntoOnePdfBehindTheAsposeCheck()
         Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString())
         IO.Directory.CreateDirectory(folder)
         Dim mail = CType(New Microsoft.Office.Interop.Outlook.Application().CreateItem(Microsoft.Office.Interop.Outlook.OlItemType.olMailItem), Microsoft.Office.Interop.Outlook.MailItem)
-        For Each pageCount In {1, 2}
-            Dim file = IO.Path.Combine(folder, "Part" & pageCount & ".pdf")
-            Using pdf As New PdfSharp.Pdf.PdfDocument()
-                For i = 1 To pageCount
-                    pdf.AddPage()
-                Next
-                pdf.Save(file)
-            End Using
-            mail.Attachments.Add(file)
-        Next
+        OfficeFilesTests.WriteDocx(IO.Path.Combine(folder, "Letter.docx"), New DocumentFormat.OpenXml.Wordprocessing.Body(New DocumentFormat.OpenXml.Wordprocessing.Paragraph(New DocumentFormat.OpenXml.Wordprocessing.Run(New DocumentFormat.OpenXml.Wordprocessing.Text("Dear Bob")))))
+        mail.Attachments.Add(IO.Path.Combine(folder, "Letter.docx"))
+        Using pdf As New PdfSharp.Pdf.PdfDocument()
+            pdf.AddPage()
+            pdf.AddPage()
+            pdf.Save(IO.Path.Combine(folder, "Part.pdf"))
+        End Using
+        mail.Attachments.Add(IO.Path.Combine(folder, "Part.pdf"))
         Dim compose As New GartaNia.Client.Common.ComposePdf.ComposePdfOutlookObject()
         For i = 1 To 2
             Dim outlookAttachment = mail.Attachments(i)
@@ -59,16 +81,19 @@ Public Class ClientCommonTests
             compose.AttachmentItems.Add(New GartaNia.Client.Common.ComposePdf.ComposePdfOutlookAttachmentItem(attachment))
         Next
         Dim output = compose.CreateOutputItem("Both", compose.Id, False, Nothing)
-        For Each item In compose.AttachmentItems
-            For page = 0 To item.GetPageCount() - 1
-                output.Pages.Add(New GartaNia.Client.ComposePdf.ComposePdfOutputPage(item, page))
-            Next
-        Next
         Dim target = IO.Path.Combine(folder, "Both.pdf")
-        output.GeneratePdf(target)
-        Using result = PdfSharp.Pdf.IO.PdfReader.Open(target, PdfSharp.Pdf.IO.PdfDocumentOpenMode.InformationOnly)
-            Assert.Equal(3, result.PageCount)
-        End Using
+        OfficeFilesTests.BehindTheAsposeCheck(
+            Sub()
+                For Each item In compose.AttachmentItems
+                    For page = 0 To item.GetPageCount() - 1
+                        output.Pages.Add(New GartaNia.Client.ComposePdf.ComposePdfOutputPage(item, page))
+                    Next
+                Next
+                output.GeneratePdf(target)
+            End Sub)
+        Dim pages = OfficeFilesTests.PdfPages(target)
+        Assert.Equal(3, pages.Count)
+        Assert.Contains("Dear Bob", pages(0))
     End Sub
 
 End Class

@@ -67,6 +67,7 @@ Public Class TabsTests
             If Not server.HasExited Then server.Kill()
         End Try
     End Sub
+
     <Fact>
     Public Sub OtherTabs_OpenBehindTheLicenceCheck()
         Dim port = ServerStandIn.FreePort()
@@ -79,6 +80,110 @@ Public Class TabsTests
             Next
             Assert.Contains("shipments: Annual accounts 2025 (Balance sheet)", output)
             Assert.DoesNotContain("failed", output)
+        Finally
+            If Not server.HasExited Then server.Kill()
+        End Try
+    End Sub
+    <Fact>
+    Public Sub DigitalPost_TheFailedAndTheSelectedMessagesOfAShipmentGoToThePostServiceAndAReceiptIsShown()
+        Dim port = ServerStandIn.FreePort()
+        Dim data = ServerStandIn.CopyData()
+        Dim server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("TabsTests.server.log"))
+        Try
+            Dim output = ExplorerTry.RunInOwnProcess(port, "DigitalPost")
+            Assert.Contains("messages: 1 DocumentConvertedToPDF, Failed; 2 DocumentConvertedToPDF, Failed; 3 DocumentConvertedToPDF (shipment 8)", output)
+            Assert.Contains("failed sent again: 1 Havn Shipping A/S DocumentConvertedToPDF, TechnicalReceiptReceived; 2 Bo Holm DocumentConvertedToPDF, ProcessedWithoutSending; 3 DocumentConvertedToPDF (shipment 2)", output)
+            Assert.Contains("selected sent: 1 Havn Shipping A/S DocumentConvertedToPDF, TechnicalReceiptReceived; 2 Bo Holm DocumentConvertedToPDF, ProcessedWithoutSending; 3 Nordic Property A/S DocumentConvertedToPDF, TechnicalReceiptReceived (shipment 4)", output)
+            Assert.Contains("message: Delivered to 30405060 as ", output)
+            Assert.DoesNotContain("failed:", output)
+            Dim delivered = XDocument.Load(data).Root.Element("records").Elements("DigitalPostDelivery")
+            Assert.Equal({"1 30405060 1002", "3 41526374 1002"}, delivered.Select(Function(d) $"{d.Attribute("messageId").Value} {d.Attribute("address").Value} {d.Attribute("documentId").Value}"))
+        Finally
+            If Not server.HasExited Then server.Kill()
+        End Try
+    End Sub
+    <Fact>
+    Public Sub Journal_ItemsAreMadeAtTheTopAndUnderAnItemUnderFreeNamesAndOneIsDeleted()
+        Dim port = ServerStandIn.FreePort()
+        Dim data = ServerStandIn.CopyData()
+        Dim server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("TabsTests.server.log"))
+        Try
+            Dim output = ExplorerTry.RunInOwnProcess(port, "Journal")
+            Assert.Contains("name of another item: @General_AnItemWithThatNameAlreadyExist", output)
+            Assert.Contains("journal: Contracts, Leases", output)
+            Assert.Contains("children of Contracts: Rental", output)
+            Assert.Contains("journal after Leases is deleted: Contracts", output)
+            Assert.DoesNotContain("failed:", output)
+            Dim items = XDocument.Load(data).Root.Element("records").Elements("TaxonomyItem").ToList()
+            Assert.Equal({"Contracts K01 0", "Rental K01.1 " & items.First().Attribute("id").Value},
+                         items.Select(Function(i) $"{i.Attribute("displayName").Value} {i.Attribute("alias").Value} {i.Attribute("parentId").Value}"))
+        Finally
+            If Not server.HasExited Then server.Kill()
+        End Try
+    End Sub
+    <Fact>
+    Public Sub Signing_ADocumentIsSentForSigningToTheSigningServiceAndTheEnvelopeIsKept()
+        Dim signingPort = ServerStandIn.FreePort()
+        Dim signingUrl = $"http://127.0.0.1:{signingPort}/"
+        Dim signing As New Process With {.StartInfo = New ProcessStartInfo("mono", $"""{Path.Combine(ServerStandIn.Folder, "..", "SigningApi", "bin", "Debug", "SigningApi.exe")}"" {signingPort} gartania access-key") With {
+            .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True}}
+        signing.Start()
+        Dim port = ServerStandIn.FreePort()
+        Dim data = ServerStandIn.CopyData()
+        Dim server As Process = Nothing
+        Try
+            ' The installation's account at the signing service, and the settings that lead 044 to it.
+            Dim apiKey = Guid.NewGuid()
+            For attempt = 1 To 50
+                Try
+                    SigningServer.Account.CreateAccount(signingUrl, "gartania", "access-key", apiKey, "42", "Example Ltd")
+                    Exit For
+                Catch ex As Exception When attempt < 50
+                    Threading.Thread.Sleep(200)
+                End Try
+            Next
+            Dim content = Text.Encoding.UTF8.GetBytes("Balance sheet 2025: assets 1,200, liabilities 800")
+            AddBalanceSheetContent(data, content)
+            Dim document = XDocument.Load(data)
+            document.Root.Element("settings").Add(From setting In {({"607", signingUrl}), ({"2718", "42"}), ({"2719", apiKey.ToString()})}
+                                                  Select New XElement("Value", New XAttribute("setting", setting(0)), New XAttribute("value", setting(1)), New XAttribute("userValue", ""), New XAttribute("allowUserSetting", "0")))
+            document.Save(data)
+            server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("TabsTests.server.log"))
+
+            Dim output = ExplorerTry.RunInOwnProcess(port, "Signing")
+            Assert.Contains("without an e-mail address: @General_FieldIsMandatory", output)
+            Assert.DoesNotContain("failed:", output)
+            Using web As New Net.WebClient()
+                web.Headers("apikey") = apiKey.ToString()
+                Dim sent = Assert.Single(Newtonsoft.Json.Linq.JArray.Parse(web.DownloadString(signingUrl & "42/envelopes")))
+                Assert.Equal({"Balance sheet", "1", "Anne Berg", "anne@havn.example"},
+                             {sent("MessageSubject").ToString(), sent("Status").ToString(), sent("Signers")(0)("Name").ToString(), sent("Signers")(0)("Email").ToString()})
+                Assert.Equal(content, web.DownloadData(signingUrl & "blobs/" & sent("EnvelopeId").ToString()))
+                Dim kept = XDocument.Load(data).Root.Element("records").Elements("Envelope").Single()
+                Assert.Equal({sent("EnvelopeId").ToString(), "1002", "1"}, {"envelopeId", "mainDocumentDocumentId", "createdById"}.Select(Function(a) kept.Attribute(a).Value))
+            End Using
+        Finally
+            If server IsNot Nothing AndAlso Not server.HasExited Then server.Kill()
+            If Not signing.HasExited Then signing.Kill()
+        End Try
+    End Sub
+    <Fact>
+    Public Sub ExternalPublish_ADocumentIsPublishedOnAFileSiteListedAndUnpublished()
+        Dim port = ServerStandIn.FreePort()
+        Dim data = ServerStandIn.CopyData()
+        Dim site = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        AddBalanceSheetContent(data, Text.Encoding.UTF8.GetBytes("Balance sheet 2025"),
+            New XElement("ExternalPublishSite", New XAttribute("externalPublishSiteId", "1"), New XAttribute("name", "Annual reports"), New XAttribute("type", "5"),
+                New XAttribute("targetSiteUrl", site), New XAttribute("graphAPIClientID", ""), New XAttribute("publishAsName", ""), New XAttribute("userName", ""),
+                New XAttribute("password", ""), New XAttribute("position", "1"), New XAttribute("userNames", ""), New XAttribute("userGroups", ""),
+                New XAttribute("publishAsPdf", "3"), New XAttribute("fixedPath", "published")))
+        Dim server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("TabsTests.server.log"), ioMap:=True)
+        Try
+            Dim output = ExplorerTry.RunInOwnProcess(port, "ExternalPublish")
+            Assert.Contains("published: Balance sheet as Balance sheet.xlsx on Annual reports, on the site: Balance sheet 2025", output)
+            Assert.Contains("after unpublishing: 0, on the site: False", output)
+            Assert.DoesNotContain("failed:", output)
+            Assert.Empty(XDocument.Load(data).Root.Element("records").Elements("ExternalPublishedElement"))
         Finally
             If Not server.HasExited Then server.Kill()
         End Try
@@ -121,13 +226,42 @@ Public Module TabsTry
         Return tree
     End Function
 
+    ''' <summary>The document Balance sheet selected in the explorer grid of its file (the grid has the focus).</summary>
+    Public Sub SelectBalanceSheet(explorer As Form)
+        SelectAnnualAccounts(explorer)
+        Dim grid = Member(explorer, "OUTreeExplorer")
+        OnUi(explorer, Sub()
+                           grid.SelectItem(1002, Global.GartaNia.Fundamentals.Enums.NodeType.Document)
+                           grid.FocusGrid()
+                       End Sub)
+        Threading.Thread.Sleep(1000)
+    End Sub
+
+    ''' <summary>
+    ''' Gives the document Balance sheet in the data its record (as the client's model writes it) and
+    ''' content for its active version.
+    ''' </summary>
+    Public Sub AddBalanceSheetContent(data As String, content As Byte(), ParamArray more As XElement())
+        Dim document = XDocument.Load(data)
+        Dim records = document.Root.Element("records")
+        records.Add(XElement.Parse("<Document id=""1002"" parentId=""101"" parentType=""3"" fileId=""101"" fileStatus=""0"" title=""Balance sheet"" phraseMergeType=""0"" DocumentTypeId=""1"" extension=""xlsx"" created=""2026-11-02 09:15:00Z"" lastEdited=""2026-11-02 09:15:00Z"" lastUsed=""2026-11-02 09:15:00Z"" type=""0"" number="""" published=""0001-01-01 00:00:00Z"" offlineState=""0"" deletedDate=""0001-01-01 00:00:00Z"" properties_LastEdited=""2026-11-02 09:15:00Z"" attachmentCount=""0"" linkType=""0"" disableMerge=""0"" documentUsageType=""0"" checkOutDate=""0001-01-01 00:00:00Z"" isUsedAsLetterMergeSource=""0"" isLetterMergeSourceShortcut=""0"" canViewDocument=""1"" enableArchiving=""0"" automaticDiscardingState=""0"" automaticDiscardedDate=""0001-01-01 00:00:00Z"" deliveryType=""0"" permissionRootRecordId=""0"" permissionRootTableId=""0"" permissionsDisconnected=""0"" identityType=""0"" sqlServerUtcDate=""2026-11-02 09:15:00Z"" visitStatus=""0"" documentDirection=""0"" publicAccess=""0"" publicAccessStatus=""0"" certifiedBySigning=""0""><referencedExcelDocuments /></Document>"),
+                    New XElement("DocumentContent", New XAttribute("path", "balance-sheet.xlsx"), New XAttribute("extension", "xlsx"), New XAttribute("content", Convert.ToBase64String(content))), more)
+        records.Elements("DocumentVersion").Single(Function(v) v.Attribute("id").Value = "5003").SetAttributeValue("contentPath", "balance-sheet.xlsx")
+        document.Save(data)
+    End Sub
+
+    ''' <summary>Executes the action as the main window does.</summary>
+    Public Sub Execute(explorer As Form, job As Global.GartaNia.Client.ActionModel.ActionBase)
+        OnUi(explorer, Sub() Call New Global.GartaNia.Client.ActionModel.Action(job).Execute())
+    End Sub
+
     ''' <summary>
     ''' A web-service provider signed in as account (in one session) against the stand-in on port, or
-    ''' in the client's process against the client's server.
+    ''' (port 0) in the client's process against the client's server.
     ''' </summary>
     Public Function SignIn(port As Integer, account As String, password As String) As Providers.WebService.Provider
         Dim url = "http://127.0.0.1:" & port
-        If Global.GartaNia.ApplicationContext.CurrentWebServer Is Nothing Then Global.GartaNia.ApplicationContext.CreateWebServerApplicationContext(url, url)
+        If port > 0 Then Global.GartaNia.ApplicationContext.CreateWebServerApplicationContext(url, url)
         Dim oneSession = Session.WebServiceSession.Create()
         Dim user = Users.User.LoadByPassword(Providers.WebService.Provider.Create(oneSession), account, password, "")
         Return Providers.WebService.Provider.Create(oneSession, user, account, password)
@@ -141,13 +275,7 @@ End Module
 ''' </summary>
 Public Module TasksTry
     Public Sub Run(explorer As Form)
-        SelectAnnualAccounts(explorer)
-        Dim grid = Member(explorer, "OUTreeExplorer")
-        OnUi(explorer, Sub()
-                           grid.SelectItem(1002, Global.GartaNia.Fundamentals.Enums.NodeType.Document)
-                           grid.FocusGrid()
-                       End Sub)
-        Threading.Thread.Sleep(1000)
+        SelectBalanceSheet(explorer)
         Console.WriteLine("selected: " & OnUi(explorer, Function() CStr(Member(explorer, "OUItem").ItemName)))
         ' The button of a task type that RefreshTaskTypeButtons makes for AddTaskClick.
         Dim provider = Global.GartaNia.Client.Common.MyApplication.Provider
@@ -310,5 +438,129 @@ Public Module OtherTabsTry
         Next
         Dim post = Member(explorer, "DigitalPostExplorer")
         Console.WriteLine("shipments: " & OnUi(explorer, Function() String.Join(", ", CType(Member(Member(post, "_Shipments"), "Items"), IEnumerable).Cast(Of DigitalPost.Shipment)().Select(Function(s) $"{s.MessageTitle} ({s.DocumentTitle})"))))
+    End Sub
+End Module
+
+''' <summary>
+''' Digital post: on the digital post tab demo sends the failed messages of the shipment again (the
+''' post service delivers to a company, a person without a CPR number is not subscribed), then the
+''' message selected in the explorer, and shows the receipt of a delivered message (DigitalPostAction).
+''' </summary>
+Public Module DigitalPostTry
+    Public Sub Run(explorer As Form)
+        OnUi(explorer, Sub() CType(Member(explorer, "DigitalPostButtonItem"), DevComponents.DotNetBar.BaseItem).RaiseClick())
+        Threading.Thread.Sleep(1000)
+        Dim post = Member(explorer, "DigitalPostExplorer")
+        Dim messages = CType(Member(post, "_Messages"), Global.GartaNia.Client.UserInterface.BaseClasses.ItemGridExplorer(Of DigitalPost.Message))
+        OnUi(explorer, Sub() post.SelectItem(1, Global.GartaNia.Fundamentals.Enums.NodeType.Shipment))
+        PrintMessages(explorer, "messages")
+        OnUi(explorer, Sub() CallMember(explorer, "DigitalPostRetryErroredButtonItem_Click", Nothing, EventArgs.Empty))
+        PrintMessages(explorer, "failed sent again")
+        OnUi(explorer, Sub()
+                           messages.SelectWhere(Function(m) m.Id = 3)
+                           CallMember(explorer, "DigitalPostRetrySelectedButtonItem_Click", Nothing, EventArgs.Empty)
+                       End Sub)
+        PrintMessages(explorer, "selected sent")
+        OnUi(explorer, Sub() messages.SelectWhere(Function(m) m.Id = 1))
+        explorer.BeginInvoke(New MethodInvoker(Sub() CallMember(explorer, "ShowReceiptDataButtonItem_Click", Nothing, EventArgs.Empty)))
+        AdministrationTry.PrintMessage()
+    End Sub
+
+    ''' <summary>Prints the messages of the selected shipment (id, recipient, status) and the shipment's status.</summary>
+    Private Sub PrintMessages(explorer As Form, title As String)
+        Dim post = Member(explorer, "DigitalPostExplorer")
+        Console.WriteLine(title & ": " & OnUi(explorer, Function() String.Join("; ", CType(Member(Member(post, "_Messages"), "Items"), IEnumerable).Cast(Of DigitalPost.Message)().
+            Select(Function(m) String.Join(" ", {m.Id.ToString(), m.ContactDisplayName, m.Status.ToString()}.Where(Function(t) t <> "")))) &
+            $" (shipment {CInt(CType(post.SelectedShipment, DigitalPost.Shipment).Status)})"))
+    End Sub
+End Module
+
+''' <summary>
+''' Journal: demo makes the journal items Contracts and (first under Contracts' name: the form's own
+''' message) Leases at the top, Rental under Contracts, and deletes Leases (TaxonomyAction).
+''' </summary>
+Public Module JournalTry
+    Public Sub Run(explorer As Form)
+        OnUi(explorer, Sub() CType(Member(explorer, "JournalButtonItem"), DevComponents.DotNetBar.BaseItem).RaiseClick())
+        Dim tree = CType(Member(explorer, "JournalTree"), DevComponents.AdvTree.AdvTree)
+        Dim host As Form = Nothing
+        Dim field = NewItem(explorer, host, "K01", "Contracts")
+        field = NewItem(explorer, host, "K02", "contracts")
+        Console.WriteLine("name of another item: " & OnUi(host, Function() CType(Member(field, "DocumentBaseErrorProvider"), ErrorProvider).GetError(CType(Member(field, "_NameBox"), Control))))
+        OnUi(host, Sub() CType(Member(field, "_NameBox"), TextBox).Text = "Leases")
+        ClickChildButton(field)
+        Threading.Thread.Sleep(1000)
+        Console.WriteLine("journal: " & TopLevel(explorer, tree))
+        Dim contracts = OnUi(explorer, Function() tree.Nodes.Cast(Of DevComponents.AdvTree.Node)().First(Function(n) n.Text = "Contracts"))
+        OnUi(explorer, Sub() tree.SelectedNode = contracts)
+        NewItem(explorer, host, "K01.1", "Rental")
+        ExplorerTry.ShowChildren(explorer, contracts, "Rental")
+        Dim leases = OnUi(explorer, Function() CType(tree.Nodes.Cast(Of DevComponents.AdvTree.Node)().First(Function(n) n.Text = "Leases").Tag, Nodes.NodeBase))
+        Execute(explorer, New Global.GartaNia.Client.ActionModel.TaxonomyAction With {.Job = Global.GartaNia.Fundamentals.Enums.Job.JournalItemDelete,
+            .Id = leases.Id, .Type = leases.NodeType, .ParentId = 0, .Tree = tree})
+        Console.WriteLine("journal after Leases is deleted: " & TopLevel(explorer, tree))
+    End Sub
+
+    ''' <summary>Clicks the journal's new-item button, fills the form and saves it; the form's inner control.</summary>
+    Private Function NewItem(explorer As Form, ByRef host As Form, [alias] As String, name As String) As Control
+        explorer.BeginInvoke(New MethodInvoker(Sub() CType(Member(explorer, "JournalCreateButtonItem"), DevComponents.DotNetBar.BaseItem).RaiseClick()))
+        Dim field = WaitForObjectForm(host)
+        OnUi(host, Sub()
+                       CType(Member(field, "_AliasBox"), TextBox).Text = [alias]
+                       CType(Member(field, "_NameBox"), TextBox).Text = name
+                   End Sub)
+        ClickChildButton(field)
+        Threading.Thread.Sleep(1000)
+        Return field
+    End Function
+
+    Private Function TopLevel(explorer As Form, tree As DevComponents.AdvTree.AdvTree) As String
+        Return OnUi(explorer, Function() String.Join(", ", tree.Nodes.Cast(Of DevComponents.AdvTree.Node)().Select(Function(n) n.Text)))
+    End Function
+End Module
+
+''' <summary>
+''' Signing: demo selects the document Balance sheet and asks for its electronic signing with the
+''' ribbon's button; first without the signer's e-mail address (the form's own message), then to Anne
+''' Berg (DocumentSigning: through 044 to the signing service).
+''' </summary>
+Public Module SigningTry
+    Public Sub Run(explorer As Form)
+        SelectBalanceSheet(explorer)
+        explorer.BeginInvoke(New MethodInvoker(Sub() CType(Member(explorer, "SignelectronicallyButtonItem"), DevComponents.DotNetBar.BaseItem).RaiseClick()))
+        Dim host As Form = Nothing
+        Dim field = WaitForObjectForm(host)
+        OnUi(host, Sub() CType(Member(field, "_NameBox"), TextBox).Text = "Anne Berg")
+        ClickChildButton(field)
+        Console.WriteLine("without an e-mail address: " & OnUi(host, Function() CType(Member(field, "DocumentBaseErrorProvider"), ErrorProvider).GetError(CType(Member(field, "_EmailBox"), Control))))
+        OnUi(host, Sub() CType(Member(field, "_EmailBox"), TextBox).Text = "anne@havn.example")
+        ClickChildButton(field)
+        Threading.Thread.Sleep(3000)
+    End Sub
+End Module
+
+''' <summary>
+''' External publishing: demo publishes the document Balance sheet on the file site Annual reports
+''' (the site's publish button), the external publishing tab lists it, and demo unpublishes it marked.
+''' </summary>
+Public Module ExternalPublishTry
+    Public Sub Run(explorer As Form)
+        SelectBalanceSheet(explorer)
+        Dim site = ExternalPublish.ExternalPublishSite.LoadById(Global.GartaNia.Client.Common.MyApplication.Provider, 1)
+        OnUi(explorer, Sub() CallMember(explorer, "ExternalPublishGeneral_Click", New DevComponents.DotNetBar.ButtonItem With {.Tag = site}, EventArgs.Empty))
+        OnUi(explorer, Sub() CType(Member(explorer, "EPButtonItem"), DevComponents.DotNetBar.BaseItem).RaiseClick())
+        Dim list = CType(Member(explorer, "EPElementsExplorer"), Global.GartaNia.Client.UserInterface.Forms.ExternalPublish.ExternalPublishedElementsExplorer)
+        Dim rows = OnUi(explorer, Function()
+                                      list.Reload()
+                                      Return list.Items.ToList()
+                                  End Function)
+        Dim published = rows.Single().Element
+        Dim file = published.Location.Replace("\"c, "/"c)
+        Console.WriteLine("published: {0} as {1} on {2}, on the site: {3}", published.Title, published.PublishName, published.ExternalPublishSiteName, IO.File.ReadAllText(file))
+        OnUi(explorer, Sub()
+                           rows.ForEach(Sub(r) r.Marked = True)
+                           CallMember(explorer, "EPUnpublishMarkedButtonItem_Click", Nothing, EventArgs.Empty)
+                       End Sub)
+        Console.WriteLine("after unpublishing: {0}, on the site: {1}", OnUi(explorer, Function() list.Items.Count), IO.File.Exists(file))
     End Sub
 End Module

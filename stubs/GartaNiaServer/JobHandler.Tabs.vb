@@ -1,19 +1,30 @@
 ' Stands in for the jobs of the GartaNia application server behind the client's other ribbon tabs
 ' (issue 20): the tasks (notifications of the task type) and their task lists and types, the alerts
 ' of a user and the subscriptions (alerts set on a document or file) that make them, the agenda
-' (committees, meetings, agenda items and the documents attached to them), the journal, digital
-' post, mail lists and external publishing. Each answers from the data file in the element form the
-' client's model writes and reads; what the client saves is stored and loaded back.
+' (committees, meetings, agenda items and the documents attached to them), the journal's items and
+' the items filed under a journal item, the digital post shipments and their messages (sent through
+' a stand-in of the post service the server hands them to), the envelopes sent for signing, the
+' documents published on an external site (a file site stands in for the site's server), and the
+' user information and groups these tabs ask for. Each answers from the data file in the element
+' form the client's model writes and reads; what the client saves is stored and loaded back.
 Partial Public Class JobHandler
 
     Private Const TASK_STATUS_COMPLETED As Integer = 2
     Private Const ALERT_EVENT_NOTIFICATION As Integer = 5
     Private Const NODETYPE_AGENDA_MEETING As Integer = 79
     Private Const NODETYPE_AGENDA_COMMITTEE As Integer = 91
+    Private Const NODETYPE_JOURNAL_ITEM As Integer = 49
+    Private Const NODETYPE_JOURNAL_TOP As Integer = 380
     Private Const MEETING_ENDED As Integer = 4
+    ' Message.StatusEnum and Shipment.StatusEnum of the digital post.
+    Private Const MESSAGE_NOT_SUBSCRIBED As Integer = 4
+    Private Const MESSAGE_SENT As Integer = 8
+    Private Const MESSAGE_FAILED As Integer = 32
+    Private Const SHIPMENT_RUNNING As Integer = 2
+    Private Const SHIPMENT_COMPLETED As Integer = 4
+    Private Const SHIPMENT_COMPLETED_WITH_ERRORS As Integer = 8
 
     ' Notification.FilterType, a flag each.
-    Private Const FILTER_ALL As Integer = 1
     Private Const FILTER_COMPLETED As Integer = 2
     Private Const FILTER_UNCOMPLETED As Integer = 4
     Private Const FILTER_OVERDUE As Integer = 8
@@ -172,6 +183,80 @@ Partial Public Class JobHandler
                     DateTime.Parse(Attr(s, "c"), Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.AdjustToUniversal) <= till))
             Case "LoadMessagesByShipmentId"
                 Return ListAnswer(_Data.Records("Message").Where(Function(m) Attr(m, "shId") = P_(p, "shI")))
+            Case "LoadShipmentById"
+                Return ObjectAnswer(_Data.FindRecord("Shipment", "id", P_(p, "id")))
+            Case "LoadMessageById"
+                Return ObjectAnswer(_Data.FindRecord("Message", "id", P_(p, "id")))
+            Case "RetryShipmentMessages"
+                ' The failed messages of the shipment go to the post service again.
+                Dim failed As List(Of XElement) = _Data.Records("Message").Where(Function(m) Attr(m, "shId") = P_(p, "shipmentId") AndAlso (MessageStatus(m) And MESSAGE_FAILED) <> 0).ToList()
+                failed.ForEach(AddressOf SendByPost)
+                Return String.Empty
+            Case "RetryMessage"
+                Dim message As XElement = _Data.FindRecord("Message", "id", P_(p, "id"))
+                If message IsNot Nothing Then SendByPost(message)
+                Return String.Empty
+
+            ' ---- the journal's items (taxonomy items: a topic may be chosen for a file or document, a folder holds topics) ----
+            Case "Taxonomy_Save"
+                Dim saved As New XElement("TaxonomyItem", New XAttribute("id", P_(p, "id")), New XAttribute("parentId", P_(p, "parentId")),
+                    New XAttribute("alias", P_(p, "sAlias")), New XAttribute("displayName", P_(p, "displayName")), New XAttribute("description", P_(p, "description")),
+                    New XAttribute("selectionAllowed", P_(p, "selectionAllowed")), New XAttribute("synchronizeSource", P_(p, "synchronizeSource")),
+                    New XAttribute("synchronizeIdentifier", P_(p, "synchronizeIdentifier")))
+                Return SaveRecord(saved, "TaxonomyItem", "id").ToString()
+            Case "Taxonomy_LoadById"
+                Return ObjectAnswer(_Data.FindRecord("TaxonomyItem", "id", P_(p, "itemId")))
+            Case "Taxonomy_CheckName"
+                ' True when no other item under the same parent has the name or the alias.
+                Return (Not _Data.Records("TaxonomyItem").Any(Function(i) Attr(i, "id") <> P_(p, "itemId") AndAlso Attr(i, "parentId") = P_(p, "parentId") AndAlso
+                    (String.Equals(Attr(i, "displayName"), P_(p, "name"), StringComparison.OrdinalIgnoreCase) OrElse (P_(p, "alias") <> "" AndAlso Attr(i, "alias") = P_(p, "alias"))))).ToString()
+            Case "Taxonomy_Delete"
+                ' The item and the items below it.
+                Dim ids As New HashSet(Of String) From {P_(p, "itemId")}
+                Dim found As Integer
+                Do
+                    found = ids.Count
+                    ids.UnionWith(_Data.Records("TaxonomyItem").Where(Function(i) ids.Contains(Attr(i, "parentId"))).Select(Function(i) Attr(i, "id")).ToList())
+                Loop While ids.Count > found
+                _Data.Records("TaxonomyItem").Where(Function(i) ids.Contains(Attr(i, "id"))).ToList().ForEach(Sub(i) i.Remove())
+                _Data.Save()
+                Return String.Empty
+
+            ' ---- signing: the envelopes sent for signing (the signing service keeps their signers and documents) ----
+            Case "Envelope_Save"
+                Dim envelope As XElement = FirstObject(P_(p, "envelope"))
+                If Attr(envelope, "internalEnvelopeId") = "" OrElse Attr(envelope, "internalEnvelopeId") = "0" Then
+                    envelope.SetAttributeValue("createdById", userId)
+                    envelope.SetAttributeValue("created", DateTime.UtcNow.ToString("u"))
+                End If
+                Return SaveRecord(New XElement("Envelope", envelope.Attributes(), envelope.Elements()), "Envelope", "internalEnvelopeId").ToString()
+            Case "Envelope_LoadById"
+                Return ObjectAnswer(_Data.FindRecord("Envelope", "internalEnvelopeId", P_(p, "internalEnvelopeId")))
+            Case "Envelope_LoadActive"
+                ' Created and running envelopes.
+                Return ListAnswer(_Data.Records("Envelope").Where(Function(e) {"0", "1"}.Contains(Attr(e, "status"))))
+
+            ' ---- external publishing: the sites, and the documents published on them ----
+            Case "ExternalPublish_Sites_LoadAll"
+                Return ListAnswer(_Data.Records("ExternalPublishSite"))
+            Case "ExternalPublishSite_LoadById"
+                Return ObjectAnswer(_Data.FindRecord("ExternalPublishSite", "externalPublishSiteId", P_(p, "id")))
+            Case "ExternalPublishedElement_Publish"
+                Return ObjectAnswer(PublishOnSite(P_(p, "itemId"), P_(p, "itemTableId"), P_(p, "externalPublishSiteId"), FirstObject(P_(p, "externalPublishNode")), user))
+            Case "ExternalPublishedElement_LoadAll", "ExternalPublishedElement_LoadFiltered"
+                Return ListAnswer(_Data.Records("ExternalPublishedElement"))
+            Case "ExternalPublishedElement_LoadByRecordId"
+                Return ListAnswer(_Data.Records("ExternalPublishedElement").Where(Function(e) Attr(e, "recordId") = P_(p, "recordId") AndAlso Attr(e, "tableId") = P_(p, "tableId")))
+            Case "ExternalPublishedElement_Unpublish"
+                ' The file leaves the site, the element the list.
+                Dim element As XElement = _Data.FindRecord("ExternalPublishedElement", "externalPublishedElementId", P_(p, "id"))
+                If element IsNot Nothing Then
+                    IO.File.Delete(Attr(element, "location"))
+                    element.Remove()
+                    _Data.Save()
+                End If
+                Return String.Empty
+
         End Select
         Return Nothing
     End Function
@@ -351,6 +436,106 @@ Partial Public Class JobHandler
             _Data.Save()
         End If
     End Sub
+
+#End Region
+
+#Region " Journal "
+
+    ''' <summary>
+    ''' The journal tree's level under a journal item (parentType JournalItem), or its top level
+    ''' (parentType Item, parent 0): the journal items as JournalItemNode elements. Nothing for the
+    ''' levels of other trees.
+    ''' </summary>
+    Private Function JournalTreeLevel(ByVal p As Dictionary(Of String, String)) As IEnumerable(Of XElement)
+        Dim parentType As Integer = CInt(P_(p, "parentType"))
+        If parentType <> NODETYPE_JOURNAL_TOP AndAlso parentType <> NODETYPE_JOURNAL_ITEM Then Return Nothing
+        Dim parentId As String = If(parentType = NODETYPE_JOURNAL_TOP, "0", P_(p, "parentId"))
+        Dim items As List(Of XElement) = _Data.Records("TaxonomyItem").ToList()
+        Return items.Where(Function(i) Attr(i, "parentId") = parentId).Select(Function(i) New XElement("JournalItemNode",
+            New XAttribute("id", Attr(i, "id")), New XAttribute("name", Attr(i, "displayName")), New XAttribute("alias", Attr(i, "alias")),
+            New XAttribute("parent", parentId), New XAttribute("parentNodeType", If(parentId = "0", NODETYPE_JOURNAL_TOP, NODETYPE_JOURNAL_ITEM)),
+            New XAttribute("nodeType", NODETYPE_JOURNAL_ITEM), New XAttribute("hasChildren", If(items.Any(Function(c) Attr(c, "parentId") = Attr(i, "id")), "1", "0")))).ToList()
+    End Function
+
+#End Region
+
+#Region " External publishing: the publishing site "
+
+    ''' <summary>
+    ''' The publishing site (a server of its own in production) as the application server uses it,
+    ''' here a file site: the document's current content is written as "title.extension" into the
+    ''' folder the node names, and the published element records where it went and who published it.
+    ''' </summary>
+    Private Function PublishOnSite(ByVal itemId As String, ByVal tableId As String, ByVal siteId As String, ByVal node As XElement, ByVal user As XElement) As XElement
+        Dim site As XElement = _Data.FindRecord("ExternalPublishSite", "externalPublishSiteId", siteId)
+        Dim document As XElement = _Data.Nodes.FirstOrDefault(Function(n) Attr(n, "id") = itemId AndAlso Attr(n, "nodeType") = NODETYPE_DOCUMENT.ToString())
+        If site Is Nothing OrElse document Is Nothing Then Return Nothing
+        Dim content As XElement = ReadPackage(New XElement("DocumentContent", New XAttribute("documentId", itemId), New XAttribute("versionId", "0")))
+        IO.Directory.CreateDirectory(Attr(node, "path"))
+        Dim location As String = IO.Path.Combine(Attr(node, "path"), Attr(document, "name") & "." & Attr(document, "extension"))
+        IO.File.WriteAllBytes(location, Convert.FromBase64String(Attr(content, "content")))
+        Dim now As String = DateTime.UtcNow.ToString("u")
+        Dim element As New XElement("ExternalPublishedElement", New XAttribute("recordId", itemId), New XAttribute("tableId", tableId),
+            New XAttribute("externalPublishSiteId", siteId), New XAttribute("externalPublishSiteName", Attr(site, "name")), New XAttribute("remoteRecordId", "0"),
+            New XAttribute("remoteParentId", "0"), New XAttribute("externalPublishNode", Attr(node, "path")), New XAttribute("destinationGuid", Guid.NewGuid().ToString()),
+            New XAttribute("remoteParentName", Attr(node, "name")), New XAttribute("publishDate", now), New XAttribute("publishVersion", Attr(document, "majorVersion")),
+            New XAttribute("publishName", IO.Path.GetFileName(location)), New XAttribute("publishedBy", Attr(user, "userId")), New XAttribute("publishedByName", Attr(user, "userName")),
+            New XAttribute("lastEdited", now), New XAttribute("lastEditedBy", Attr(user, "userId")), New XAttribute("lastEditedBy_DisplayName", Attr(user, "userName")),
+            New XAttribute("majorVersion", Attr(document, "majorVersion")), New XAttribute("title", Attr(document, "name")), New XAttribute("extension", Attr(document, "extension")),
+            New XAttribute("location", location))
+        SaveRecord(element, "ExternalPublishedElement", "externalPublishedElementId")
+        Return element
+    End Function
+
+#End Region
+
+#Region " Digital post: the post service "
+
+    ''' <summary>
+    ''' The post service (a server of its own in production) as the application server uses it: a
+    ''' message whose recipient has a digital post address (a company's CVR number, a person's CPR
+    ''' number) is delivered into the recipient's post box (a DigitalPostDelivery record) and gets
+    ''' the technical receipt; a recipient without one is not subscribed (the message is processed
+    ''' without sending, to be printed); an unknown recipient fails. The shipment then is completed,
+    ''' completed with errors, or still running.
+    ''' </summary>
+    Private Sub SendByPost(ByVal message As XElement)
+        Dim contact As XElement = _Data.Records("Company").Concat(_Data.Records("Person")).FirstOrDefault(Function(c) Attr(c, "contactId") = Attr(message, "cId"))
+        Dim shipment As XElement = _Data.FindRecord("Shipment", "id", Attr(message, "shId"))
+        Dim status As Integer = MessageStatus(message) And Not (MESSAGE_FAILED Or MESSAGE_SENT Or MESSAGE_NOT_SUBSCRIBED)
+        message.SetAttributeValue("err", Nothing)
+        If contact Is Nothing Then
+            status = status Or MESSAGE_FAILED
+            message.SetAttributeValue("err", "Unknown recipient " & Attr(message, "cId"))
+        Else
+            Dim address As String = If(contact.Name.LocalName = "Company", Attr(contact, "cVR"), Attr(contact, "cpr"))
+            message.SetAttributeValue("cDN", Attr(contact, "displayName"))
+            message.SetAttributeValue("recipientSubscribed", address <> "")
+            If address = "" Then
+                status = status Or MESSAGE_NOT_SUBSCRIBED
+            Else
+                Dim uuid As String = Guid.NewGuid().ToString()
+                _Data.AddRecord(New XElement("DigitalPostDelivery", New XAttribute("messageId", Attr(message, "id")), New XAttribute("address", address),
+                    New XAttribute("documentId", If(shipment Is Nothing, "", Attr(shipment, "dId"))), New XAttribute("title", If(shipment Is Nothing, "", Attr(shipment, "m"))),
+                    New XAttribute("messageUUID", uuid), New XAttribute("delivered", DateTime.UtcNow.ToString("u"))))
+                status = status Or MESSAGE_SENT
+                message.SetAttributeValue("msgUID", uuid)
+                message.SetAttributeValue("tR", "Delivered to " & address & " as " & uuid)
+            End If
+        End If
+        message.SetAttributeValue("s", status)
+        message.SetAttributeValue("lastEdited", DateTime.UtcNow.ToString("u"))
+        If shipment IsNot Nothing Then
+            Dim messages As List(Of XElement) = _Data.Records("Message").Where(Function(m) Attr(m, "shId") = Attr(message, "shId")).ToList()
+            shipment.SetAttributeValue("s", If(messages.Any(Function(m) (MessageStatus(m) And MESSAGE_FAILED) <> 0), SHIPMENT_COMPLETED_WITH_ERRORS,
+                If(messages.All(Function(m) (MessageStatus(m) And (MESSAGE_SENT Or MESSAGE_NOT_SUBSCRIBED)) <> 0), SHIPMENT_COMPLETED, SHIPMENT_RUNNING)))
+        End If
+        _Data.Save()
+    End Sub
+
+    Private Shared Function MessageStatus(ByVal message As XElement) As Integer
+        Return CInt(If(Attr(message, "s") = "", "1", Attr(message, "s")))
+    End Function
 
 #End Region
 

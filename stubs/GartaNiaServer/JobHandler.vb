@@ -138,7 +138,10 @@ Partial Public Class JobHandler
             Case "NodeBase_LoadTreeLevel"
                 Dim addressBookLevel As IEnumerable(Of XElement) = AddressBookTreeLevel(p)
                 If addressBookLevel IsNot Nothing Then Return ListAnswer(addressBookLevel)
-                Return ListAnswer(TreeLevel(CInt(P_(p, "parentId")), CInt(P_(p, "parentType")), P_(p, "showDocuments") = "1"))
+                Dim journalLevel As IEnumerable(Of XElement) = JournalTreeLevel(p)
+                If journalLevel IsNot Nothing Then Return ListAnswer(journalLevel)
+                ' A level of the templates (nodeType Template) holds the template documents too.
+                Return ListAnswer(TreeLevel(CInt(P_(p, "parentId")), CInt(P_(p, "parentType")), P_(p, "showDocuments") = "1" OrElse P_(p, "nodeType") = NODETYPE_TEMPLATE))
             Case "NodeBase_LoadByIdAndType"
                 Return ObjectAnswer(WithHasChildren(_Data.Nodes.FirstOrDefault(Function(n) CStr(n.Attribute("id")) = P_(p, "id") AndAlso CStr(n.Attribute("nodeType")) = P_(p, "nodeType")), True))
             Case "OrganizationalUnitLoadById"
@@ -223,7 +226,11 @@ Partial Public Class JobHandler
                  "Agenda_CommitteeSave", "Agenda_CommitteeLoadById", "Agenda_MeetingSave", "Agenda_MeetingLoadById", "Agenda_Meeting_LoadByCommitteeId",
                  "Agenda_MeetingLoadUpcoming", "Agenda_MeetingLoadCompleted", "Agenda_CommitteeMemberLoadByCommitteeId", "AgendaItem_Save", "AgendaItem_LoadById", "GartaNia_Fundamentals_Provider_AgendaAttachment_Save",
                  "GartaNia_Fundamentals_Provider_AgendaAttachment_LoadById", "GartaNia_Fundamentals_Provider_AgendaAttachment_LoadByAgendaItemId",
-                 "GetOrganizationHierachyByItemId", "LoadSearchQuery", "LoadMessagesByShipmentId"
+                 "GetOrganizationHierachyByItemId", "LoadSearchQuery", "LoadMessagesByShipmentId",
+                 "LoadShipmentById", "LoadMessageById", "RetryShipmentMessages", "RetryMessage",
+                 "Taxonomy_Save", "Taxonomy_LoadById", "Taxonomy_CheckName", "Taxonomy_Delete", "Envelope_Save", "Envelope_LoadById", "Envelope_LoadActive",
+                 "ExternalPublish_Sites_LoadAll", "ExternalPublishSite_LoadById", "ExternalPublishedElement_Publish", "ExternalPublishedElement_LoadAll",
+                 "ExternalPublishedElement_LoadFiltered", "ExternalPublishedElement_LoadByRecordId", "ExternalPublishedElement_Unpublish"
                 Return RunTabsJob(name, p, caller)
             ' ---- the administration windows: users, units, types, currencies, labels, menus, logs ... (JobHandler.Administration.vb) ----
             Case "User_Save", "OrganizationalUnitLoadLevel", "OrganizationalUnitSave", "DocumentType_Save", "Currency_Command_LoadAll", "Currency_Command_Save",
@@ -231,13 +238,18 @@ Partial Public Class JobHandler
                  "LoadAllReports", "SaveReport", "WebHook_Save", "APIApplication_Save", "LoadAllCaseArchiveMappings", "SaveCaseArchiveMapping",
                  "SearchCriteria_Save", "UserMobile_LoadAll", "UserMobile_Expire", "LoadLog", "SaveLog", "Log_Search_LoadLog", "PermissionLogLoadPermissionLog",
                  "Save_PreferencesPerUser", "EmailAddress_Model_SaveList", "LoadLinkedPictureByRecordId",
-                 "SaveLinkedPicture", "SaveThumbLinkedPicture", "DeleteLinkedPictureByRecordId"
+                 "SaveLinkedPicture", "SaveThumbLinkedPicture", "DeleteLinkedPictureByRecordId", "TemplateFolder_Save", "TemplateFolder_LoadById"
                 Return RunAdministrationJob(name, p, caller)
 
             ' ---- the forms explorer: the form designer's forms (JobHandler.Forms.vb) ----
             Case "MetaForm_FormLoadByParentId", "MetaForm_FieldLoadByType", "MetaForm_InUse", "FormFolder_Save",
                  "MetaForm_FormLoadByTypeWithTitle", "MetaForm_FormLoadByFormId", "MetaForm_FieldLoadFieldsByFormId", "FormData_Save", "FormDataLoad"
                 Return RunFormsJob(name, p, caller)
+            ' ---- the Workflow Studio: names, copies, deletion, related types, permissions; event links; instances (JobHandler.Studio.vb) ----
+            Case "Workflow_CheckName", "Workflow_Copy", "Workflow_Disable", "Workflow_Delete", "Workflow_LoadRelatedObjectTypeIds",
+                 "Workflow_SaveRelatedObjectTypeIds", "WorkflowCopyPermissionAndTypes", "LoadPermissionByNodeIdAndType",
+                 "GetAllWorkflowSystemEvents", "SaveWorkflowSystemEvent", "DeleteWorkflowSystemEvent", "MetaForm_FormLoadByType", "LoadAllWorkflowInstanceNodes", "GetWorkflowInstanceById", "SaveWorkflowInstance", "GetWorkflowSendEventList", "GetSendEventsByInstanceId", "AddEventToWorkflowSendEventQueue"
+                Return RunStudioJob(name, p, caller)
 
             ' ---- what the user may do on a record (JobHandler.Permission.vb) ----
             Case "LoadPermission", "HasPermission"
