@@ -19,6 +19,12 @@ Public Class AddinTests
     Private Const PhraseLibraryButtonId As String = "adxRibbonButton_50e6c9bbaacc4a4ea47a3e4aa74c22d4"
     ' The inspector's "Save in GartaNia" (its caption is a label key until the labels are loaded).
     Private Const SaveButtonId As String = "adxRibbonButton_4c6bbb413bd5467fa77218c92d24fc7a"
+    Private Const EmailInformationButtonId As String = "adxRibbonButton_a8386fd9887747ca929b0c8dbe84d8e7"
+    ' Word's "Check in published", "Undo Edit", "Properties" and distribution merge buttons.
+    Private Const CheckInPublishedButtonId As String = "adxRibbonButton_3efc4899a0fa4d81a83b2b3a0db2953d"
+    Private Const UndoEditButtonId As String = "adxRibbonButton_c72b7da3b8534cd8a564dfaff2fa6e9f"
+    Private Const PropertiesButtonId As String = "adxRibbonButton_becfc09cc8fc43128e810ed6b7b84569"
+    Private Const DistributionMergeButtonId As String = "adxRibbonButton_62ebd4f9a54f4af49ab11f7d4324814b"
     Private Const Account As String = "demo"
     Private Const Password As String = "Addin-Test-1"
 
@@ -28,6 +34,7 @@ Public Class AddinTests
     Private ReadOnly _hostDir As String
     Private ReadOnly _template As String
     Private ReadOnly _document As String
+    Private ReadOnly _leaseAgreement As String
 
     Public Sub New()
         Dim port = ServerStandIn.FreePort()
@@ -58,8 +65,21 @@ Public Class AddinTests
         store.Root.Element("nodes").Add(
             CheckedOutDocument(1003, "Offer template", 1, 653, "dotx", 2, -1, _template),
             CheckedOutDocument(1004, "Lease draft", 100, 3, "docx", 0, 100, _document))
+        ' "Lease agreement" (1000) too, edited in its copy; demo's home directory holds the checked-out folder.
+        _leaseAgreement = Path.Combine(checkOutDir, "Lease agreement.docx")
+        Using word = DocumentFormat.OpenXml.Packaging.WordprocessingDocument.Create(_leaseAgreement, DocumentFormat.OpenXml.WordprocessingDocumentType.Document)
+            word.AddMainDocumentPart().Document = New DocumentFormat.OpenXml.Wordprocessing.Document(New DocumentFormat.OpenXml.Wordprocessing.Body(
+                New DocumentFormat.OpenXml.Wordprocessing.Paragraph(New DocumentFormat.OpenXml.Wordprocessing.Run(New DocumentFormat.OpenXml.Wordprocessing.Text("Lease of the head-office floor, as edited")))))
+        End Using
+        Dim leaseNode = store.Root.Element("nodes").Elements("Document").Single(Function(d) CStr(d.Attribute("id")) = "1000")
+        leaseNode.SetAttributeValue("checkedoutto", 1)
+        leaseNode.SetAttributeValue("checkOutPath", _leaseAgreement)
+        Dim leaseRecord = store.Root.Element("records").Elements("Document").Single(Function(d) CStr(d.Attribute("id")) = "1000")
+        leaseRecord.SetAttributeValue("checkOutToId", 1)
+        leaseRecord.SetAttributeValue("checkOutPath", _leaseAgreement)
         ' The user of this process's Windows account (for the single sign-on), with preferences of its own.
         Dim demo = store.Root.Element("users").Elements("account").Elements("User").Single(Function(u) CStr(u.Attribute("account")) = Account)
+        demo.SetAttributeValue("homeDirectory", _hostDir)
         Dim windowsUser As New XElement(demo)
         windowsUser.SetAttributeValue("userId", 3)
         windowsUser.SetAttributeValue("account", Environment.UserName)
@@ -132,12 +152,7 @@ Public Class AddinTests
     ' holding the bytes the host attached.
     <Fact>
     Public Sub SavingAMailFilesItAndItsAttachmentInTheFileItAnswers()
-        Dim config = Path.Combine(_hostDir, "GartaNia.exe.config")
-        Dim client = XDocument.Load(config)
-        Dim customServer = client.Descendants("setting").Single(Function(s) CStr(s.Attribute("name")) = "GartaNiaCustomServer").Element("value").Value
-        client.Descendants("setting").Single(Function(s) CStr(s.Attribute("name")) = "GartaNiaServer").Element("value").Value = customServer
-        client.Save(config)
-
+        UseSingleSignOn()
         Dim output = RunHost("--reply-to-file", "100", SaveButtonId)
         Assert.DoesNotContain("Dialog LoginForm", output)
         Assert.Matches("User_LoadByAccount \(\d+\) account=" & Text.RegularExpressions.Regex.Escape(Environment.UserName) & " ", ServerOutput)
@@ -156,6 +171,57 @@ Public Class AddinTests
         Dim version = records.Elements("DocumentVersion").Single(Function(v) CStr(v.Attribute("documentId")) = CStr(attachment.Attribute("id")))
         Dim content = records.Elements("DocumentContent").Single(Function(c) CStr(c.Attribute("path")) = CStr(version.Attribute("contentPath")))
         Assert.Equal(Enumerable.Range(0, 300).Select(Function(i) CByte(i Mod 256)).ToArray(), Convert.FromBase64String(CStr(content.Attribute("content"))))
+    End Sub
+
+    ''' <summary>The add-in's single sign-on on: this test's client configuration names the Windows sign-in server too.</summary>
+    Private Sub UseSingleSignOn()
+        Dim config = Path.Combine(_hostDir, "GartaNia.exe.config")
+        Dim client = XDocument.Load(config)
+        Dim customServer = client.Descendants("setting").Single(Function(s) CStr(s.Attribute("name")) = "GartaNiaCustomServer").Element("value").Value
+        client.Descendants("setting").Single(Function(s) CStr(s.Attribute("name")) = "GartaNiaServer").Element("value").Value = customServer
+        client.Save(config)
+    End Sub
+
+    ' The e-mail information window: once the mail is saved, it names the file the mail went to.
+    <Fact>
+    Public Sub EmailInformationNamesTheFileOfASavedMail()
+        UseSingleSignOn()
+        Dim output = RunHost("--reply-to-file", "100", SaveButtonId, EmailInformationButtonId)
+        Dim information = output.Substring(output.IndexOf("Dialog EmailInformationForm"))
+        Assert.Contains("| 2026-0001 Office lease |", information.Substring(0, information.IndexOf(vbLf)))
+    End Sub
+
+    ' Word on "Lease agreement", checked out to demo: the distribution merge button opens its pane, the
+    ' properties button the document's window (the host closes it), and "Check in published" closes
+    ' the document and files the copy as version 3.0, the published one; the check-out ends.
+    <Fact>
+    Public Sub CheckingInPublishedFilesTheCopyAsANewMajorVersion()
+        Dim output = RunHost("--word", "--open", _leaseAgreement, "--login", Account, Password, DistributionMergeButtonId, PropertiesButtonId, CheckInPublishedButtonId)
+        Assert.Contains("Task pane GartaNia.Client.OutlookComAddIn.DistributionADXWordTaskPane: shown", output)
+        Assert.Contains("Dialog DocumentBaseHost", output)
+        Assert.Contains("Click """ & CheckInPublishedButtonId & """: OnClick raised" & vbLf & "Documents open in Word: 0", output)
+
+        Dim data = XDocument.Load(_data)
+        Dim version = data.Root.Element("records").Elements("DocumentVersion").Single(Function(v) CStr(v.Attribute("documentId")) = "1000" AndAlso CStr(v.Attribute("majorVersion")) = "3")
+        Assert.Equal({"0", "1"}, {CStr(version.Attribute("minorVersion")), CStr(version.Attribute("active"))})
+        Dim content = data.Root.Element("records").Elements("DocumentContent").Single(Function(c) CStr(c.Attribute("path")) = CStr(version.Attribute("contentPath")))
+        Using word = DocumentFormat.OpenXml.Packaging.WordprocessingDocument.Open(New MemoryStream(Convert.FromBase64String(CStr(content.Attribute("content")))), False)
+            Assert.Equal("Lease of the head-office floor, as edited", word.MainDocumentPart.Document.Body.InnerText)
+        End Using
+        Assert.Equal("0", CStr(data.Root.Element("nodes").Elements("Document").Single(Function(d) CStr(d.Attribute("id")) = "1000").Attribute("checkedoutto")))
+    End Sub
+
+    ' "Undo Edit" asks whether the changes are to be dropped (the host says yes): the document closes,
+    ' its copy is deleted, the check-out ends and no version is added.
+    <Fact>
+    Public Sub UndoingTheEditEndsTheCheckOutWithoutAVersion()
+        Dim output = RunHost("--word", "--open", _leaseAgreement, "--login", Account, Password, UndoEditButtonId)
+        Assert.Contains("@undodocchanges" & vbLf & "  the host closed it with its button ""Yes""", output)
+        Assert.Contains("Documents open in Word: 0", output)
+        Dim data = XDocument.Load(_data)
+        Assert.Equal("0", CStr(data.Root.Element("nodes").Elements("Document").Single(Function(d) CStr(d.Attribute("id")) = "1000").Attribute("checkedoutto")))
+        Assert.Equal(2, data.Root.Element("records").Elements("DocumentVersion").Count(Function(v) CStr(v.Attribute("documentId")) = "1000"))
+        Assert.False(File.Exists(_leaseAgreement))
     End Sub
 
     ' The signing button: Word opens the phrase template demo checked out; the add-in logs on through

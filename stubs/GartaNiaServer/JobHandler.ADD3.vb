@@ -10,7 +10,9 @@ Partial Public Class JobHandler
     Private Function RunMailDestinationJob(ByVal name As String, ByVal p As Dictionary(Of String, String), ByVal caller As CallContext) As String
         Select Case name
             Case "LoadEmailDestinationLogByEmailKey"
-                Return ObjectAnswer(_Data.Records("DestinationLog").LastOrDefault(Function(r) CStr(r.Attribute("emailKey")) = P_(p, "emailKey")))
+                ' Each destination is kept under the name of its kind (DestinationLogFile, ...FileFolder, ...DailyMail).
+                Return ObjectAnswer({"DestinationLogFile", "DestinationLogFileFolder", "DestinationLogDailyMail"}.SelectMany(Function(kind) _Data.Records(kind)).
+                                    LastOrDefault(Function(r) CStr(r.Attribute("emailKey")) = P_(p, "emailKey")))
         End Select
         Return Nothing
     End Function

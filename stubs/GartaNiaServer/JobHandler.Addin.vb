@@ -3,7 +3,10 @@
 ' and domain), and once logged on the add-in loads the documents checked out to the user (each with
 ' the path of its copy on the client, to find which one Word or Excel is editing), a configuration
 ' of the server by its type, the automatic file creations of the integrations and the signers'
-' role types (the signing pane). All from the
+' role types (the signing pane). Its ribbon's document jobs: the usage it logs (most recently used),
+' a check-in of the document Word or Excel edits (a new published or draft version holding the
+' uploaded content, the check-out ended unless kept), the undo of a check-out, the number series of
+' a document and the form fields a distribution merge offers. All from the
 ' data file: what was stored is what is loaded.
 Partial Public Class JobHandler
 
@@ -20,9 +23,77 @@ Partial Public Class JobHandler
                 Return ListAnswer(_Data.Records("IntegrationAutomaticFileCreation"))
             Case "JobSignerRoleTypeLoadAll"
                 Return ListAnswer(_Data.Records("SignerRoleType"))
+            Case "LogUsage"
+                _Data.AddRecord(New XElement("MostRecentlyUsed", New XAttribute("userId", CallerUserId(caller)), New XAttribute("type", P_(p, "type")),
+                                             New XAttribute("recordId", P_(p, "recordId")), New XAttribute("recordString", P_(p, "recordString")),
+                                             New XAttribute("used", DateTime.UtcNow.ToString("u"))))
+                Return String.Empty
+            Case "ServerDoCheckIn"
+                Return CheckIn(P_(p, "id"), CInt(P_(p, "actionType")), P_(p, "keepDocumentCheckedOut") = "1", P_(p, "contentPath"), P_(p, "comment"), caller).ToString() & "|"
+            Case "UndoCheckOut"
+                EndCheckOut(P_(p, "id"))
+                _Data.Save()
+                Return String.Empty
+            Case "MetaForm_LoadFieldsForDocumentDistribution"
+                Return ListAnswer(_Data.Records("Field"))
+            Case "LoadByIdNumberSeries"
+                Return ObjectAnswer(_Data.FindRecord("NumberSeries", "numberSeriesId", P_(p, "numberSeriesId")))
         End Select
         Return Nothing
     End Function
+
+    ''' <summary>
+    ''' A check-in by the user the document is checked out to: a new version after the latest one
+    ''' (major for a published check-in, ActionType.NewMajorVersion 1, else minor as a draft) that
+    ''' holds the uploaded content and becomes the active (or active draft) version; the check-out
+    ''' ends unless kept. The answer is the new version's id.
+    ''' </summary>
+    Private Function CheckIn(ByVal documentId As String, ByVal actionType As Integer, ByVal keepCheckedOut As Boolean, ByVal contentPath As String,
+                             ByVal comment As String, ByVal caller As CallContext) As Integer
+        Const ACTIONTYPE_NEWMAJORVERSION As Integer = 1
+        Dim node As XElement = FindNode(documentId, NODETYPE_DOCUMENT.ToString())
+        If node Is Nothing Then Throw New ArgumentException("No document has the id " & documentId & ".", "id")
+        Dim userId As String = CallerUserId(caller)
+        If CStr(node.Attribute("checkedoutto")) <> userId Then Throw New InvalidOperationException(String.Format("The document {0} is not checked out to the user {1}.", documentId, userId))
+        If _Data.FindRecord("DocumentContent", "path", contentPath) Is Nothing Then Throw New ArgumentException("No content was uploaded under " & contentPath & ".", "contentPath")
+        Dim versions As List(Of XElement) = _Data.Records("DocumentVersion").Where(Function(v) CStr(v.Attribute("documentId")) = documentId).ToList()
+        Dim latest As XElement = versions.OrderByDescending(Function(v) CInt(v.Attribute("majorVersion"))).ThenByDescending(Function(v) CInt(v.Attribute("minorVersion"))).FirstOrDefault()
+        Dim major As Integer = If(latest Is Nothing, 0, CInt(latest.Attribute("majorVersion")))
+        Dim minor As Integer = If(latest Is Nothing, 0, CInt(latest.Attribute("minorVersion")))
+        Dim published As Boolean = actionType = ACTIONTYPE_NEWMAJORVERSION
+        If published Then
+            major += 1
+            minor = 0
+        Else
+            minor += 1
+        End If
+        For Each version As XElement In versions
+            version.SetAttributeValue(If(published, "active", "activeDraft"), 0)
+        Next
+        Dim versionId As Integer = _Data.Records("DocumentVersion").Select(Function(v) CInt(v.Attribute("id"))).DefaultIfEmpty(0).Max() + 1
+        _Data.AddRecord(New XElement("DocumentVersion", New XAttribute("id", versionId), New XAttribute("documentStoreId", 1),
+                                     New XAttribute("created", DateTime.UtcNow.ToString("u")), New XAttribute("createdBy", userId), New XAttribute("documentId", documentId),
+                                     New XAttribute("majorVersion", major), New XAttribute("minorVersion", minor), New XAttribute("active", If(published, 1, 0)),
+                                     New XAttribute("activeDraft", If(published, 0, 1)), New XAttribute("comment", If(comment, "")), New XAttribute("contentPath", contentPath)))
+        node.SetAttributeValue("majorVersion", major)
+        node.SetAttributeValue("minorVersion", minor)
+        If published Then node.SetAttributeValue("published", 1)
+        If Not keepCheckedOut Then EndCheckOut(documentId)
+        _Data.Save()
+        Return versionId
+    End Function
+
+    ''' <summary>The document is no longer checked out: its node and record forget user and path.</summary>
+    Private Sub EndCheckOut(ByVal documentId As String)
+        Dim node As XElement = FindNode(documentId, NODETYPE_DOCUMENT.ToString())
+        If node Is Nothing Then Throw New ArgumentException("No document has the id " & documentId & ".", "id")
+        node.SetAttributeValue("checkedoutto", 0)
+        node.SetAttributeValue("checkOutPath", Nothing)
+        Dim record As XElement = _Data.FindRecord("Document", "id", documentId)
+        If record Is Nothing Then Return
+        record.SetAttributeValue("checkOutToId", 0)
+        record.SetAttributeValue("checkOutPath", "")
+    End Sub
 
     ''' <summary>
     ''' The user of account and domain; a user kept without a domain is found from any domain, as

@@ -231,6 +231,10 @@ Partial Public Class JobHandler
                  "SaveLinkedPicture", "SaveThumbLinkedPicture", "DeleteLinkedPictureByRecordId"
                 Return RunAdministrationJob(name, p, caller)
 
+            ' ---- the Office add-in's ribbon: usage logged, check-in, undo of a check-out, number series, merge fields (JobHandler.Addin.vb) ----
+            Case "LogUsage", "ServerDoCheckIn", "UndoCheckOut", "LoadByIdNumberSeries", "MetaForm_LoadFieldsForDocumentDistribution"
+                Return RunAddinJob(name, p, caller)
+
             ' ---- what the user may do on a record (JobHandler.Permission.vb) ----
             Case "LoadPermission", "HasPermission"
                 Return RunPermissionJob(name, p, caller)

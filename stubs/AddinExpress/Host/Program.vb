@@ -137,6 +137,7 @@ Module Program
             Dim clicked As Boolean = buttons.Any(Function(b) b.PerformClick(document))
             Console.WriteLine("Click """ & name & """: " & If(buttons.Count = 0, "no such button", If(clicked, "OnClick raised", "the button is hidden or disabled")))
             Pump(addin)
+            Console.WriteLine("Documents open in Word: " & wordApp.Documents.Count)
             PrintButtons(addin, document)
         Next
         For Each manager As AddinExpress.WD.ADXWordTaskPanesManager In FindComponents(Of AddinExpress.WD.ADXWordTaskPanesManager)(addin)
