@@ -20,6 +20,9 @@ Public Class AddinTests
     ' The inspector's "Save in GartaNia" (its caption is a label key until the labels are loaded).
     Private Const SaveButtonId As String = "adxRibbonButton_4c6bbb413bd5467fa77218c92d24fc7a"
     Private Const EmailInformationButtonId As String = "adxRibbonButton_a8386fd9887747ca929b0c8dbe84d8e7"
+    Private Const SaveAndSendReadButtonId As String = "adxRibbonButton_a3625479a6a7401e804f15c498b13911"
+    Private Const DnoLinkButtonId As String = "adxRibbonButton_5057be660024475abc1be7c178ff5596"
+    Private Const UrlToDocumentButtonId As String = "adxRibbonButton_73fe1b46304f43c9ad96668fd680abe2"
     ' Word's "Check in published", "Undo Edit", "Properties" and distribution merge buttons.
     Private Const CheckInPublishedButtonId As String = "adxRibbonButton_3efc4899a0fa4d81a83b2b3a0db2953d"
     Private Const UndoEditButtonId As String = "adxRibbonButton_c72b7da3b8534cd8a564dfaff2fa6e9f"
@@ -107,7 +110,8 @@ Public Class AddinTests
                             New XAttribute("parentNodeType", parentType), New XAttribute("nodeType", 5), New XAttribute("checkedoutto", 1),
                             New XAttribute("checkOutPath", checkOutPath), New XAttribute("checkOutDate", "2026-12-01 09:00:00Z"),
                             New XAttribute("extension", extension), New XAttribute("documentTypeId", documentType), New XAttribute("FileID", fileId),
-                            New XAttribute("fileSize", 0), New XAttribute("majorVersion", 1), New XAttribute("minorVersion", 0))
+                            New XAttribute("fileSize", 0), New XAttribute("majorVersion", 1), New XAttribute("minorVersion", 0),
+                            New XAttribute("isshortcut", 0), New XAttribute("published", 0), New XAttribute("isOffline", 0), New XAttribute("offlineState", 0))
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -222,6 +226,30 @@ Public Class AddinTests
         Assert.Equal("0", CStr(data.Root.Element("nodes").Elements("Document").Single(Function(d) CStr(d.Attribute("id")) = "1000").Attribute("checkedoutto")))
         Assert.Equal(2, data.Root.Element("records").Elements("DocumentVersion").Count(Function(v) CStr(v.Attribute("documentId")) = "1000"))
         Assert.False(File.Exists(_leaseAgreement))
+    End Sub
+
+    ' Outlook's attach buttons on the opened mail: the host checks "Lease agreement" in the add-in's tree
+    ' of GartaNia items; "DNO link" attaches a link file to the mail, "URL to document" writes the
+    ' document's address into it.
+    <Fact>
+    Public Sub AttachingALinkAndTheAddressOfADocumentToAMail()
+        UseSingleSignOn()
+        Dim output = RunHost("--pick", "Lease agreement", DnoLinkButtonId, UrlToDocumentButtonId)
+        Assert.Contains("the host checked ""Lease agreement"" in the tree", output)
+        Assert.Contains("attachments: Offer.pdf, Lease agreement.dno;", output)
+        Assert.Matches("its text ends: http://127\.0\.0\.1:\d+/\S*number=2026-0001-0001", output)
+    End Sub
+
+    ' Save & send on the opened mail (the read-mode button): the add-in marks the mail and sends it, and
+    ' files it through the save wizard once it reaches Sent Items.
+    <Fact>
+    Public Sub SaveAndSendSendsTheMailAndFilesItOnceSent()
+        UseSingleSignOn()
+        Dim output = RunHost("--reply-to-file", "100", SaveAndSendReadButtonId)
+        Assert.Contains("E-mail sent, attachments: Offer.pdf", output)
+        Assert.Contains("Dialog ImportEMail", output)
+        Dim nodes = XDocument.Load(_data).Root.Element("nodes").Elements("Document")
+        Assert.Equal("100", CStr(Assert.Single(nodes, Function(d) CStr(d.Attribute("name")) = "Offer for case 2024-117").Attribute("parent")))
     End Sub
 
     ' The signing button: Word opens the phrase template demo checked out; the add-in logs on through

@@ -516,7 +516,7 @@ Partial Public Class Engine
     End Sub
 
 
-    Private Sub _SaveFolderItems_ItemAdd(ByVal item As Object)
+    Private Sub _SaveFolderItems_ItemAdd(ByVal item As Object) Handles _SaveFolderItems.ItemAdd
         Dim SaveToGartaNia As Boolean = False
         Dim UserIdMatches As Boolean = False
 

@@ -162,6 +162,8 @@ Partial Public Class Engine
             If hostType = AddinExpress.MSO.ADXOfficeHostApp.ohaOutlook Then
                 ' In Outlook, the phrase library button follows the advanced panel flag.
                 _AddinModule.PhraseLibraryOutlookRibbonButton.Visible = IsEnabledAdvancedPanel
+                ' A mail saved and sent from GartaNia is filed once it reaches Sent Items (_SaveFolderItems_ItemAdd).
+                _SaveFolderItems = OutlookApp.Session.GetDefaultFolder(Global.Microsoft.Office.Interop.Outlook.OlDefaultFolders.olFolderSentMail).Items
             End If
 
             Track("ConnectionCheckBackgroundWorker_DoWork. AfterInitializeProvider INSIDE - End")

@@ -5,9 +5,9 @@
 ' of the server by its type, the automatic file creations of the integrations and the signers'
 ' role types (the signing pane). Its ribbon's document jobs: the usage it logs (most recently used),
 ' a check-in of the document Word or Excel edits (a new published or draft version holding the
-' uploaded content, the check-out ended unless kept), the undo of a check-out, the number series of
-' a document and the form fields a distribution merge offers. All from the
-' data file: what was stored is what is loaded.
+' uploaded content, the check-out ended unless kept), the undo of a check-out, a new check-out, the
+' number series of a document, whether it was deleted, the document states and the form fields a
+' distribution merge offers. All from the data file: what was stored is what is loaded.
 Partial Public Class JobHandler
 
     ''' <summary>
@@ -34,6 +34,14 @@ Partial Public Class JobHandler
                 EndCheckOut(P_(p, "id"))
                 _Data.Save()
                 Return String.Empty
+            Case "GetIsDocumentDeleted"
+                ' Document.TypeDelete: NotDeleted (0) while its node stands in the tree, DeletedPermanently (2) once gone.
+                Return If(FindNode(P_(p, "documentId"), NODETYPE_DOCUMENT.ToString()) Is Nothing, "2", "0")
+            Case "SaveCheckOutInfo"
+                StartCheckOut(P_(p, "id"), P_(p, "userId"), P_(p, "checkOutPath"))
+                Return String.Empty
+            Case "LoadAllDocumentStatus"
+                Return ListAnswer(_Data.Records("DocumentStatus"))
             Case "MetaForm_LoadFieldsForDocumentDistribution"
                 Return ListAnswer(_Data.Records("Field"))
             Case "LoadByIdNumberSeries"
@@ -82,6 +90,23 @@ Partial Public Class JobHandler
         _Data.Save()
         Return versionId
     End Function
+
+    ''' <summary>The document is checked out to the user, its copy at checkOutPath (node and record).</summary>
+    Private Sub StartCheckOut(ByVal documentId As String, ByVal userId As String, ByVal checkOutPath As String)
+        Dim node As XElement = FindNode(documentId, NODETYPE_DOCUMENT.ToString())
+        If node Is Nothing Then Throw New ArgumentException("No document has the id " & documentId & ".", "id")
+        Dim now As String = DateTime.UtcNow.ToString("u")
+        node.SetAttributeValue("checkedoutto", userId)
+        node.SetAttributeValue("checkOutPath", checkOutPath)
+        node.SetAttributeValue("checkOutDate", now)
+        Dim record As XElement = _Data.FindRecord("Document", "id", documentId)
+        If record IsNot Nothing Then
+            record.SetAttributeValue("checkOutToId", userId)
+            record.SetAttributeValue("checkOutPath", checkOutPath)
+            record.SetAttributeValue("checkOutDate", now)
+        End If
+        _Data.Save()
+    End Sub
 
     ''' <summary>The document is no longer checked out: its node and record forget user and path.</summary>
     Private Sub EndCheckOut(ByVal documentId As String)

@@ -231,8 +231,9 @@ Partial Public Class JobHandler
                  "SaveLinkedPicture", "SaveThumbLinkedPicture", "DeleteLinkedPictureByRecordId"
                 Return RunAdministrationJob(name, p, caller)
 
-            ' ---- the Office add-in's ribbon: usage logged, check-in, undo of a check-out, number series, merge fields (JobHandler.Addin.vb) ----
-            Case "LogUsage", "ServerDoCheckIn", "UndoCheckOut", "LoadByIdNumberSeries", "MetaForm_LoadFieldsForDocumentDistribution"
+            ' ---- the Office add-in's ribbon: usage logged, check-in and check-out, number series, states, merge fields (JobHandler.Addin.vb) ----
+            Case "LogUsage", "ServerDoCheckIn", "UndoCheckOut", "LoadByIdNumberSeries", "MetaForm_LoadFieldsForDocumentDistribution",
+                 "GetIsDocumentDeleted", "LoadAllDocumentStatus", "SaveCheckOutInfo"
                 Return RunAddinJob(name, p, caller)
 
             ' ---- what the user may do on a record (JobHandler.Permission.vb) ----

@@ -297,8 +297,13 @@ Namespace Microsoft.Office.Interop.Outlook
             End Get
         End Property
 
+        ''' <summary>An item came into the folder (saved, moved or sent there).</summary>
+        Public Event ItemAdd(ByVal Item As Object)
+
         Friend Sub Add(ByVal item As Object)
-            If Not _Items.Contains(item) Then _Items.Add(item)
+            If _Items.Contains(item) Then Return
+            _Items.Add(item)
+            RaiseEvent ItemAdd(item)
         End Sub
 
         Friend Sub Remove(ByVal item As Object)
@@ -545,7 +550,22 @@ Namespace Microsoft.Office.Interop.Outlook
     Public Class UserProperty
         Public Property Name As String
         Public Property Type As OlUserPropertyType
+
+        Private _Value As Object
+
+        ''' <summary>Kept in the property's type, as Outlook keeps it: a yes/no property holds a Boolean, a number a Double.</summary>
         Public Property Value As Object
+            Get
+                Return _Value
+            End Get
+            Set(value As Object)
+                Select Case Type
+                    Case OlUserPropertyType.olYesNo : _Value = CBool(value)
+                    Case OlUserPropertyType.olNumber : _Value = CDbl(value)
+                    Case Else : _Value = value
+                End Select
+            End Set
+        End Property
 
         Friend Parent As UserProperties
 
@@ -917,7 +937,8 @@ Namespace Microsoft.Office.Interop.Outlook
         End Sub
 
         Friend Sub PutInto(ByVal folder As MAPIFolder)
-            If ParentFolder IsNot Nothing Then ParentFolder.Items.Remove(Me)
+            ' An item saved again in its own folder stays there (and does not come into it anew).
+            If ParentFolder IsNot Nothing AndAlso ParentFolder IsNot folder Then ParentFolder.Items.Remove(Me)
             ParentFolder = folder
             folder.Items.Add(Me)
             If _EntryID = String.Empty Then

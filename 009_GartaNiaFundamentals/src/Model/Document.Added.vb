@@ -1,6 +1,11 @@
 Namespace Model
     Partial Public Class Document
 
+        ''' <summary>The document's node of the tree (as File and FileFolder give theirs).</summary>
+        Public Overrides Function ToNodeBase() As Nodes.NodeBase
+            Return Nodes.Document.Create(Me)
+        End Function
+
         ''' <summary>
         ''' Whether the current user owns the document's agenda item (the same rule as
         ''' HierarchyItems' Document.IsOwnAgendaItem: the item's responsible, else the creator).

@@ -1,7 +1,8 @@
 ' The person at the host example's screen: the add-in's modal forms (shown on the host's thread or on
 ' the add-in's own threads) would wait for someone to answer them. This watcher prints each form the
 ' add-in opens, with its texts, and answers it through the form's own controls as a person would: the
-' login form gets the account and password given with --login and its OK button is clicked; a wizard
+' login form gets the account and password given with --login and its OK button is clicked; in a tree
+' of GartaNia items the item named with --pick is checked before OK; a wizard
 ' (the save wizard) is taken through its pages with its Next button and ended with Finish once that
 ' is enabled, as a person who accepts what the wizard proposes; any other form (a message, an error)
 ' is closed with its accept button, else its cancel button, else closed.
@@ -12,6 +13,9 @@ Module Dialogs
     Private ReadOnly _Seen As New HashSet(Of Form)
     Private _Account As String
     Private _Password As String
+
+    ''' <summary>The name of the item a person checks in a dialog's tree of GartaNia items (--pick), or Nothing.</summary>
+    Public Property Pick As String
 
     ''' <summary>Starts watching; the login form is answered only when account is given.</summary>
     Public Sub Start(ByVal account As String, ByVal password As String)
@@ -37,13 +41,19 @@ Module Dialogs
                 Try
                     form.Invoke(New Action(Sub() Answer(form)))
                 Catch ex As Exception
-                    Console.WriteLine("  (the form " & form.GetType().Name & " could not be answered: " & ex.Message & ")")
+                    Console.WriteLine("  (the form " & form.GetType().Name & " could not be answered: " & ex.GetBaseException().ToString() & ")")
                 End Try
             Next
         End While
     End Sub
 
     Private Sub Answer(ByVal form As Form)
+        Dim tree As TreeView = AllControls(form).OfType(Of TreeView)().FirstOrDefault(Function(t) t.CheckBoxes)
+        If tree IsNot Nothing AndAlso Pick IsNot Nothing AndAlso tree.Nodes.Count = 0 Then
+            ' The tree is still loading its first level: looked at again a moment later.
+            _Seen.Remove(form)
+            Return
+        End If
         Dim texts As IEnumerable(Of String) = AllControls(form).Where(Function(c) TypeOf c Is Label OrElse TypeOf c Is TextBoxBase AndAlso CType(c, TextBoxBase).ReadOnly).
                                               Select(Function(c) c.Text.Trim()).Where(Function(t) t.Length > 0).ToList()
         ' The runtime's message box draws its text itself rather than in a label.
@@ -78,8 +88,24 @@ Module Dialogs
             answering.Start()
             Return
         End If
+        If tree IsNot Nothing AndAlso Pick IsNot Nothing Then
+            Dim picked As TreeNode = FindNode(tree.Nodes, Pick)
+            If picked IsNot Nothing Then picked.Checked = True
+            Console.WriteLine("  the host " & If(picked Is Nothing, "found no", "checked") & " """ & Pick & """ in the tree (a person's answer, not Office's)")
+        End If
         CloseForm(form)
     End Sub
+
+    ''' <summary>The node of that name, the tree opened level by level (each level loads as it opens) until it is found.</summary>
+    Private Function FindNode(ByVal nodes As TreeNodeCollection, ByVal name As String) As TreeNode
+        For Each node As TreeNode In nodes.Cast(Of TreeNode)().ToList()
+            If node.Text = name Then Return node
+            node.Expand()
+            Dim found As TreeNode = FindNode(node.Nodes, name)
+            If found IsNot Nothing Then Return found
+        Next
+        Return Nothing
+    End Function
 
     ''' <summary>
     ''' Next until the wizard offers Finish (on its last page, or where Next is off), then Finish;

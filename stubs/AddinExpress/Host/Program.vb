@@ -13,7 +13,7 @@
 ' The add-in's modal forms are answered by Dialogs (a person's answers; the login form with the
 ' account and password of --login).
 '
-'   xvfb-run -a mono AddinHost.exe [--word [--open file]] [--login account password] [--reply-to-file id] ["Save in GartaNia" ...]
+'   xvfb-run -a mono AddinHost.exe [--word [--open file]] [--login account password] [--reply-to-file id] [--pick name] ["Save in GartaNia" ...]
 Module Program
 
     Private ReadOnly ExplorerRibbonId As String = "Microsoft.Outlook.Explorer"
@@ -26,6 +26,11 @@ Module Program
             args = args.Take(login).Concat(args.Skip(login + 3)).ToArray()
         Else
             Dialogs.Start(Nothing, Nothing)
+        End If
+        Dim pick As Integer = Array.IndexOf(args, "--pick")
+        If pick >= 0 AndAlso pick + 1 < args.Length Then
+            Dialogs.Pick = args(pick + 1)
+            args = args.Take(pick).Concat(args.Skip(pick + 2)).ToArray()
         End If
         If args.Length > 0 AndAlso args(0) = "--word" Then Return RunWord(args.Skip(1).ToArray())
         Dim replyTo As Integer = Array.IndexOf(args, "--reply-to-file")
@@ -83,9 +88,12 @@ Module Program
         For Each name As String In args
             ' Several ribbons may hold a button of that caption; the first one shown enabled is clicked.
             Dim buttons As List(Of ADXRibbonButton) = FindComponents(Of ADXRibbonButton)(addin).Where(Function(b) b.Caption = name OrElse b.Id = name).ToList()
+            OpenMenusHolding(addin, buttons, inspector)
             Dim clicked As Boolean = buttons.Any(Function(b) b.PerformClick(inspector) OrElse b.PerformClick(explorer))
             Console.WriteLine("Click """ & name & """: " & If(buttons.Count = 0, "no such button", If(clicked, "OnClick raised", "the button is hidden or disabled")))
             Pump(addin)
+            Console.WriteLine("E-mail " & If(mail.Sent, "sent", "not sent") & ", attachments: " & String.Join(", ", mail.Attachments.Cast(Of Outlook.Attachment)().Select(Function(a) a.FileName)) &
+                              "; its text ends: " & If(String.IsNullOrEmpty(mail.HTMLBody), mail.Body, mail.HTMLBody).Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries).LastOrDefault())
             PrintButtons(addin, inspector)
         Next
 
@@ -134,6 +142,7 @@ Module Program
         PrintButtons(addin, document)
         For Each name As String In args
             Dim buttons As List(Of ADXRibbonButton) = FindComponents(Of ADXRibbonButton)(addin).Where(Function(b) b.Caption = name OrElse b.Id = name).ToList()
+            OpenMenusHolding(addin, buttons, document)
             Dim clicked As Boolean = buttons.Any(Function(b) b.PerformClick(document))
             Console.WriteLine("Click """ & name & """: " & If(buttons.Count = 0, "no such button", If(clicked, "OnClick raised", "the button is hidden or disabled")))
             Pump(addin)
@@ -149,6 +158,13 @@ Module Program
         Console.WriteLine("AddinBeginShutdown raised")
         Return 0
     End Function
+
+    ''' <summary>A button in a dynamic menu is clicked once the menu is open: the menus holding the buttons are opened (OnCreate) first.</summary>
+    Private Sub OpenMenusHolding(ByVal addin As ADXAddinModule, ByVal buttons As List(Of ADXRibbonButton), ByVal window As Object)
+        For Each menu As ADXRibbonMenu In FindComponents(Of ADXRibbonMenu)(addin).Where(Function(m) m.Controls.Any(Function(c) buttons.Contains(TryCast(c, ADXRibbonButton))))
+            menu.PerformCreate(window)
+        Next
+    End Sub
 
     ''' <summary>The add-in's load error, as its error button reports it (none when it loaded).</summary>
     Private Sub PrintState(ByVal addin As GartaNia.Client.OutlookComAddIn.AddinModule)

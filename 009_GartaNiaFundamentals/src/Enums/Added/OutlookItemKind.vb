@@ -13,7 +13,8 @@ Namespace Enums
         E_Mail = 7
         EmailResponseButton = 8
         Inbox = 9
-        Mail = 10
+        ' The kind of a mail item: the add-in names it Mail where it finds one and E_Mail where it sends or reads one.
+        Mail = E_Mail
         Meeting = 11
         MeetingRequest = 12
         MeetingResponseNegative = 13
