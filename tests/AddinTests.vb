@@ -23,9 +23,11 @@ Public Class AddinTests
     Private Const SaveAndSendReadButtonId As String = "adxRibbonButton_a3625479a6a7401e804f15c498b13911"
     Private Const DnoLinkButtonId As String = "adxRibbonButton_5057be660024475abc1be7c178ff5596"
     Private Const UrlToDocumentButtonId As String = "adxRibbonButton_73fe1b46304f43c9ad96668fd680abe2"
-    ' Word's "Check in published", "Undo Edit", "Properties" and distribution merge buttons.
+    ' Word's finish-editing buttons (check-ins, "Undo Edit", "Properties") and distribution merge button.
     Private Const CheckInPublishedButtonId As String = "adxRibbonButton_3efc4899a0fa4d81a83b2b3a0db2953d"
     Private Const UndoEditButtonId As String = "adxRibbonButton_c72b7da3b8534cd8a564dfaff2fa6e9f"
+    Private Const CheckInDraftButtonId As String = "adxRibbonButton_73e75f84f9614b0fbc71e758a8e68484"
+    Private Const CheckInDraftAndContinueButtonId As String = "adxRibbonButton_67955946c64645b09a1132c04ce3c53f"
     Private Const PropertiesButtonId As String = "adxRibbonButton_becfc09cc8fc43128e810ed6b7b84569"
     Private Const DistributionMergeButtonId As String = "adxRibbonButton_62ebd4f9a54f4af49ab11f7d4324814b"
     Private Const Account As String = "demo"
@@ -212,6 +214,22 @@ Public Class AddinTests
         Using word = DocumentFormat.OpenXml.Packaging.WordprocessingDocument.Open(New MemoryStream(Convert.FromBase64String(CStr(content.Attribute("content")))), False)
             Assert.Equal("Lease of the head-office floor, as edited", word.MainDocumentPart.Document.Body.InnerText)
         End Using
+        Assert.Equal("0", CStr(data.Root.Element("nodes").Elements("Document").Single(Function(d) CStr(d.Attribute("id")) = "1000").Attribute("checkedoutto")))
+    End Sub
+
+    ' "Check in draft and continue" files the copy as draft 2.1 and goes on: the document is checked out
+    ' again to a copy in its number series' folder, which Word edits; "Check in draft" then files that
+    ' as draft 2.2 and closes it, ending the check-out.
+    <Fact>
+    Public Sub CheckingInDraftsGoesOnEditingOrEndsTheCheckOut()
+        Dim output = RunHost("--word", "--open", _leaseAgreement, "--login", Account, Password, CheckInDraftAndContinueButtonId, CheckInDraftButtonId)
+        Dim draftClick = output.IndexOf("Click """ & CheckInDraftButtonId & """: OnClick raised")
+        Assert.Contains("Documents open in Word: 1", output.Substring(0, draftClick).Substring(output.IndexOf("Click """ & CheckInDraftAndContinueButtonId & """: OnClick raised")))
+        Assert.Contains("Documents open in Word: 0", output.Substring(draftClick))
+        Dim data = XDocument.Load(_data)
+        Dim drafts = data.Root.Element("records").Elements("DocumentVersion").Where(Function(v) CStr(v.Attribute("documentId")) = "1000" AndAlso CStr(v.Attribute("majorVersion")) = "2" AndAlso CStr(v.Attribute("minorVersion")) <> "0").ToList()
+        Assert.Equal({"1", "2"}, drafts.Select(Function(v) CStr(v.Attribute("minorVersion"))))
+        Assert.Equal("1", CStr(drafts.Last().Attribute("activeDraft")))
         Assert.Equal("0", CStr(data.Root.Element("nodes").Elements("Document").Single(Function(d) CStr(d.Attribute("id")) = "1000").Attribute("checkedoutto")))
     End Sub
 
