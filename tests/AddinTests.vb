@@ -22,6 +22,7 @@ Public Class AddinTests
     Private Const EmailInformationButtonId As String = "adxRibbonButton_a8386fd9887747ca929b0c8dbe84d8e7"
     Private Const SaveAndSendReadButtonId As String = "adxRibbonButton_a3625479a6a7401e804f15c498b13911"
     Private Const DnoLinkButtonId As String = "adxRibbonButton_5057be660024475abc1be7c178ff5596"
+    Private Const LoadErrorButtonId As String = "adxRibbonButton_b99856473f2044dfba5092fba0ea9545"
     Private Const UrlToDocumentButtonId As String = "adxRibbonButton_73fe1b46304f43c9ad96668fd680abe2"
     ' Word's finish-editing buttons (check-ins, "Undo Edit", "Properties") and distribution merge button.
     Private Const CheckInPublishedButtonId As String = "adxRibbonButton_3efc4899a0fa4d81a83b2b3a0db2953d"
@@ -124,11 +125,15 @@ Public Class AddinTests
         End Try
     End Sub
 
+    ''' <summary>The account the host example runs as (its USER), when not this process's.</summary>
+    Private _hostUser As String
+
     ''' <summary>Runs the host example with args and returns what it printed.</summary>
     Private Function RunHost(ParamArray args As String()) As String
         Dim start As New ProcessStartInfo("mono", "AddinHost.exe " & String.Join(" ", args.Select(Function(a) """" & a & """"))) With {
             .UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = _hostDir}
         start.EnvironmentVariables("MONO_IOMAP") = "all"
+        If _hostUser IsNot Nothing Then start.EnvironmentVariables("USER") = _hostUser
         Using host = Process.Start(start)
             Dim output = host.StandardOutput.ReadToEndAsync()
             If Not host.WaitForExit(120000) Then
@@ -268,6 +273,18 @@ Public Class AddinTests
         Assert.Contains("Dialog ImportEMail", output)
         Dim nodes = XDocument.Load(_data).Root.Element("nodes").Elements("Document")
         Assert.Equal("100", CStr(Assert.Single(nodes, Function(d) CStr(d.Attribute("name")) = "Offer for case 2024-117").Attribute("parent")))
+    End Sub
+
+    ' The load-error button: with the single sign-on on, a Windows account GartaNia does not know leaves
+    ' the add-in in its load-error state; Outlook's explorer shows the button, whose click tells why.
+    <Fact>
+    Public Sub TheLoadErrorButtonTellsWhyTheAddinDidNotLoad()
+        UseSingleSignOn()
+        _hostUser = "stranger"
+        Dim output = RunHost(LoadErrorButtonId)
+        Assert.Contains("Add-in load error: @general_usernotfound", output)
+        Assert.Contains("Dialog MessageBoxForm ""GartaNia"": System.Exception: @general_usernotfound", output)
+        Assert.Contains("Click """ & LoadErrorButtonId & """: OnClick raised", output)
     End Sub
 
     ' The signing button: Word opens the phrase template demo checked out; the add-in logs on through
