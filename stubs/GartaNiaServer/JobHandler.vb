@@ -250,6 +250,10 @@ Partial Public Class JobHandler
                  "Workflow_SaveRelatedObjectTypeIds", "WorkflowCopyPermissionAndTypes", "LoadPermissionByNodeIdAndType",
                  "GetAllWorkflowSystemEvents", "SaveWorkflowSystemEvent", "DeleteWorkflowSystemEvent", "MetaForm_FormLoadByType", "LoadAllWorkflowInstanceNodes", "GetWorkflowInstanceById", "SaveWorkflowInstance", "GetWorkflowSendEventList", "GetSendEventsByInstanceId", "AddEventToWorkflowSendEventQueue"
                 Return RunStudioJob(name, p, caller)
+            ' ---- the Office add-in's ribbon: usage logged, check-in and check-out, number series, states, merge fields (JobHandler.Addin.vb) ----
+            Case "LogUsage", "ServerDoCheckIn", "UndoCheckOut", "LoadByIdNumberSeries", "MetaForm_LoadFieldsForDocumentDistribution",
+                 "GetIsDocumentDeleted", "LoadAllDocumentStatus", "SaveCheckOutInfo"
+                Return RunAddinJob(name, p, caller)
 
             ' ---- what the user may do on a record (JobHandler.Permission.vb) ----
             Case "LoadPermission", "HasPermission"
