@@ -78,7 +78,15 @@ Public Module DocumentJobsTry
         Dim jobs As New List(Of KeyValuePair(Of String, Action(Of Form))) From {
             New KeyValuePair(Of String, Action(Of Form))("EmptyFileName", AddressOf EmptyFileName),
             New KeyValuePair(Of String, Action(Of Form))("CreateFile", AddressOf CreateFile),
-            New KeyValuePair(Of String, Action(Of Form))("CreateFolder", AddressOf CreateFolder)}
+            New KeyValuePair(Of String, Action(Of Form))("CreateFolder", AddressOf CreateFolder),
+            New KeyValuePair(Of String, Action(Of Form))("ImportDocument", AddressOf ImportDocument),
+            New KeyValuePair(Of String, Action(Of Form))("EditProperties", AddressOf EditProperties),
+            New KeyValuePair(Of String, Action(Of Form))("OpenDocument", AddressOf OpenDocument),
+            New KeyValuePair(Of String, Action(Of Form))("CheckOutDocument", AddressOf CheckOutDocument),
+            New KeyValuePair(Of String, Action(Of Form))("CheckInDocument", AddressOf CheckInDocument),
+            New KeyValuePair(Of String, Action(Of Form))("VersionHistory", AddressOf VersionHistory),
+            New KeyValuePair(Of String, Action(Of Form))("UndoCheckOut", AddressOf UndoCheckOut),
+            New KeyValuePair(Of String, Action(Of Form))("CheckInOfAnotherUsersDocument", AddressOf CheckInOfAnotherUsersDocument)}
         For Each job In jobs
             Try
                 job.Value.Invoke(explorer)
@@ -134,6 +142,117 @@ Public Module DocumentJobsTry
                    End Sub)
         WaitClosed(host)
         Console.WriteLine("folder created: " & Children(explorer, SelectNode(explorer, "Example Ltd", "Legal", "2026-0003 Merger")))
+    End Sub
+
+    ''' <summary>A local file of this run's work folder with the text.</summary>
+    Public Function LocalFile(name As String, text As String) As String
+        Dim folder = Path.Combine(Path.GetTempPath(), "DocumentJobsTry")
+        Directory.CreateDirectory(folder)
+        Dim file = Path.Combine(folder, name)
+        IO.File.WriteAllText(file, text)
+        Return file
+    End Function
+
+    Private Sub ImportDocument(explorer As Form)
+        SelectNode(explorer, "Example Ltd", "Legal", "2026-0003 Merger")
+        Click(explorer, "UploadDocumentButton")
+        PickFile(LocalFile("Merger plan.txt", "Plan of the merger, first version"))
+        Dim host = WaitFor("DocumentBaseHost")
+        OnUi(host, Sub() SaveButton(host.Controls.OfType(Of Control)().First(Function(c) c.GetType().Name = "DocumentFormDesign")).PerformClick())
+        WaitClosed(host)
+        Console.WriteLine("document imported: " & WaitForText(Function() GridItems(explorer), "Merger plan"))
+    End Sub
+
+    ''' <summary>Selects the row named name in the explorer grid of the tree node at path (the grid gets the focus).</summary>
+    Public Sub SelectDocument(explorer As Form, name As String, ParamArray path As String())
+        SelectNode(explorer, path)
+        WaitForText(Function() GridItems(explorer), name)
+        Dim grid As Object = Member(explorer, "OUTreeExplorer")
+        OnUi(explorer, Sub()
+                           Dim row = Enumerable.Range(0, CInt(grid.RowsCount)).First(Function(i) CStr(grid.GetOuItemByRowIndex(i).ItemName) = name)
+                           CType(grid.OUTreeExplorerDataGridView, Control).Focus()
+                           grid.SetSelectedRowIndex(row)
+                       End Sub)
+    End Sub
+
+    ''' <summary>The text of the files the client had the system open since the last call (the run's opener records them), each read.</summary>
+    Public Function Opened() As String
+        Dim record = Environment.GetEnvironmentVariable("DOCUMENTJOBS_OPENED")
+        If record Is Nothing OrElse Not File.Exists(record) Then Return "(nothing)"
+        Dim paths = File.ReadAllLines(record).Where(Function(l) l.Length > 0).ToList()
+        File.Delete(record)
+        _LastOpened = paths.LastOrDefault()
+        Return String.Join(" | ", paths.Select(Function(p) Path.GetFileName(p) & " = " & File.ReadAllText(p)))
+    End Function
+
+    Private _LastOpened As String
+
+    Private Sub EditProperties(explorer As Form)
+        SelectDocument(explorer, "Merger plan", "Example Ltd", "Legal", "2026-0003 Merger")
+        Click(explorer, "PropertiesButtonItem")
+        Dim host = WaitFor("DocumentBaseHost")
+        OnUi(host, Sub()
+                       Dim design = host.Controls.OfType(Of Control)().First(Function(c) c.GetType().Name = "DocumentFormDesign")
+                       CType(Member(design, "_DescriptionBox"), TextBox).Text = "Steps and dates of the merger"
+                       SaveButton(design).PerformClick()
+                   End Sub)
+        WaitClosed(host)
+        Console.WriteLine("properties saved")
+    End Sub
+
+    Private Sub OpenDocument(explorer As Form)
+        SelectDocument(explorer, "Merger plan", "Example Ltd", "Legal", "2026-0003 Merger")
+        Click(explorer, "ShowVersionButtonItem")
+        Console.WriteLine("opened: " & WaitForText(AddressOf Opened, "Merger plan"))
+    End Sub
+
+    Private Sub CheckOutDocument(explorer As Form)
+        SelectDocument(explorer, "Merger plan", "Example Ltd", "Legal", "2026-0003 Merger")
+        Click(explorer, "CheckOutButtonItem")
+        Console.WriteLine("checked out: " & WaitForText(AddressOf Opened, "Merger plan"))
+    End Sub
+
+    ''' <summary>The check-out file edited, then checked in as a new version through the check-in dialog, then opened again.</summary>
+    Private Sub CheckInDocument(explorer As Form)
+        File.WriteAllText(_LastOpened, "Plan of the merger, second version")
+        SelectDocument(explorer, "Merger plan", "Example Ltd", "Legal", "2026-0003 Merger")
+        Click(explorer, "CheckInButtonItem")
+        Dim dialog = WaitFor("CheckInUndoCheckOut")
+        OnUi(dialog, Sub()
+                         CType(Member(dialog, "_CommentBox"), TextBox).Text = "Dates agreed"
+                         CType(Member(dialog, "_OkButton"), Button).PerformClick()
+                     End Sub)
+        WaitClosed(dialog)
+        OpenDocument(explorer)
+    End Sub
+
+    Private Sub VersionHistory(explorer As Form)
+        SelectDocument(explorer, "Merger plan", "Example Ltd", "Legal", "2026-0003 Merger")
+        Click(explorer, "VersionsFormButtonItem")
+        Dim form = WaitFor("DocumentVersionsForm")
+        Console.WriteLine("versions: " & OnUi(form, Function() String.Join(" | ", CType(Member(form, "_List"), ListView).Items.Cast(Of ListViewItem)().Select(Function(i) String.Join(" ", i.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(s) s.Text))))))
+        OnUi(form, Sub() form.Close())
+    End Sub
+
+    Private Sub UndoCheckOut(explorer As Form)
+        SelectDocument(explorer, "Merger plan", "Example Ltd", "Legal", "2026-0003 Merger")
+        Click(explorer, "CheckOutButtonItem")
+        WaitForText(AddressOf Opened, "Merger plan")
+        explorer.BeginInvoke(New MethodInvoker(Sub() explorer.GetType().GetMethod("Document_UndoCheckOut", Flags).Invoke(explorer, {Member(explorer, "OUItem"), Tree(explorer), Member(explorer, "OUTreeExplorer")})))
+        Dim dialog = WaitFor("CheckInUndoCheckOut")
+        OnUi(dialog, Sub() CType(Member(dialog, "_OkButton"), Button).PerformClick())
+        WaitClosed(dialog)
+        OpenDocument(explorer)
+    End Sub
+
+    ''' <summary>A check-in of a document the other user has checked out: the client's message, nothing saved.</summary>
+    Private Sub CheckInOfAnotherUsersDocument(explorer As Form)
+        SelectDocument(explorer, "Draft lease amendment", "Example Ltd", "Legal", "Contracts", "2026-0001 Office lease")
+        Click(explorer, "CheckInButtonItem")
+        Dim box = WaitFor("MessageBoxForm")
+        Console.WriteLine("check-in refused: " & FormText(box))
+        OnUi(box, Sub() CType(box.AcceptButton, Button).PerformClick())
+        WaitClosed(box)
     End Sub
 
 #End Region
@@ -197,6 +316,16 @@ Public Module DocumentJobsTry
         Return OnUi(explorer, Function() $"documents of {Tree(explorer).SelectedNode.Text}: " & String.Join(", ", Enumerable.Range(0, CInt(grid.RowsCount)).Select(Function(i) CStr(grid.GetOuItemByRowIndex(i).ItemName))))
     End Function
 
+    ''' <summary>Picks path in the open-file dialog the job shows (Mono's dialog form) and opens it.</summary>
+    Public Sub PickFile(path As String)
+        Dim form = WaitFor("DialogForm")
+        OnUi(form, Sub()
+                       Dim dialog = form.GetType().GetField("owner", Flags).GetValue(form)
+                       CType(Member(dialog, "fileNameComboBox"), ComboBox).Text = path
+                       CType(Member(dialog, "openSaveButton"), Button).PerformClick()
+                   End Sub)
+    End Sub
+
     Public Function SaveButton(container As Control) As Button
         Return container.Controls.OfType(Of Button)().First(Function(b) b.Dock = DockStyle.Bottom)
     End Function
@@ -212,17 +341,34 @@ Public Module DocumentJobsTry
         Throw New TimeoutException($"No {typeName}; open: {OpenForms()}")
     End Function
 
+    ''' <summary>The text read once it holds expected (or after seconds, as it is then).</summary>
+    Public Function WaitForText(read As Func(Of String), expected As String, Optional seconds As Integer = 30) As String
+        Dim stopAt = DateTime.Now.AddSeconds(seconds)
+        Dim text = read()
+        While Not text.Contains(expected) AndAlso DateTime.Now < stopAt
+            Threading.Thread.Sleep(300)
+            text = read()
+        End While
+        Return text
+    End Function
+
     Public Sub WaitClosed(form As Form, Optional seconds As Integer = 30)
         Dim stopAt = DateTime.Now.AddSeconds(seconds)
         While DateTime.Now < stopAt
-            If form.IsDisposed OrElse Not OnUi(form, Function() form.Visible) Then Return
+            If form.IsDisposed OrElse Not form.IsHandleCreated OrElse Not OnUi(form, Function() form.Visible) Then Return
             Threading.Thread.Sleep(200)
         End While
         Throw New TimeoutException($"{form.GetType().Name} stays open; open: {OpenForms()}")
     End Sub
 
     Public Function OpenForms() As String
-        Return String.Join(" | ", Application.OpenForms.Cast(Of Form)().ToList().Where(Function(f) f.Visible AndAlso f.GetType().Name <> "GartaNiaExplorer").Select(Function(f) f.GetType().Name & " " & f.Text & ": " & ExplorerTry.Texts(f)))
+        Return String.Join(" | ", Application.OpenForms.Cast(Of Form)().ToList().Where(Function(f) f.Visible AndAlso f.GetType().Name <> "GartaNiaExplorer").Select(Function(f) f.GetType().Name & " " & f.Text & ": " & FormText(f)))
+    End Function
+
+    ''' <summary>What a window says: its controls' texts, and a message box's message.</summary>
+    Public Function FormText(form As Form) As String
+        If form.GetType().Name = "MessageBoxForm" Then Return CStr(Member(form, "msgbox_text"))
+        Return ExplorerTry.Texts(form)
     End Function
 
     ''' <summary>Closes the windows a failed job left open over the main window.</summary>

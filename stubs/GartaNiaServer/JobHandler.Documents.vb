@@ -17,6 +17,34 @@ Partial Public Class JobHandler
                 Return SaveFile(FirstObject(P_(p, "file")), caller).ToString()
             Case "FileFolder_Save"
                 Return SaveFileFolder(FirstObject(P_(p, "fileFolder")), caller).ToString()
+            Case "CreateDocumentFromUploadFileServer"
+                ' A document from a file uploaded before (or read by the server), as an import makes it.
+                Return CreateImportedDocument(FirstObject(P_(p, "document")), P_(p, "uploadFileName"), caller)
+            Case "ServerCacheDocumentSave"
+                Return SaveDocument(FirstObject(P_(p, "document")), caller).ToString()
+            Case "ShowActive"
+                ' The document whose active version the client then fetches.
+                Return ObjectAnswer(DocumentRecord(P_(p, "id")))
+            Case "DocumentVersion_LoadActive"
+                Return ObjectAnswer(Versions(P_(p, "documentId")).LastOrDefault(Function(v) CStr(v.Attribute("active")) = "1"))
+            Case "DocumentVersion_LoadAll"
+                Return ListAnswer(Versions(P_(p, "documentId")))
+            Case "DoCheckOut"
+                Return CheckOutDocument(P_(p, "id"), caller)
+            Case "ServerDoCheckIn"
+                Return CheckInDocument(p, caller)
+            Case "UndoCheckOut"
+                ' The caller's own check-out ends; the versions stay as they were.
+                SetCheckOut(P_(p, "id"), "0")
+                Return String.Empty
+            Case "LoadByIdNumberSeries"
+                Return ObjectAnswer(_Data.FindRecord("NumberSeries", "numberSeriesId", P_(p, "numberSeriesId")))
+            Case "UserDefinedMenu_LoadByTypeIdAndType"
+                ' The user-defined menu of a file or document type (none where the data holds none).
+                Return ObjectAnswer(_Data.Records("UserDefinedMenu").FirstOrDefault(Function(r) CStr(r.Attribute("typeId")) = P_(p, "typeId") AndAlso CStr(r.Attribute("nodeType")) = P_(p, "nodeType")))
+            Case "FileFolder_InUse"
+                ' Whether a document in the folder (or its sub folders) is checked out.
+                Return InUse(P_(p, "fileFolderId"), NODETYPE_FILEFOLDER.ToString()).ToString()
         End Select
         Return Nothing
     End Function
@@ -108,7 +136,143 @@ Partial Public Class JobHandler
 
 #End Region
 
+
+#Region " Documents "
+
+    ''' <summary>The document's tree node and record (Nothing where the data holds none).</summary>
+    Private Function DocumentNode(ByVal id As String) As XElement
+        Return FindNode(id, NODETYPE_DOCUMENT.ToString())
+    End Function
+
+    Private Function DocumentRecord(ByVal id As String) As XElement
+        Dim record As XElement = _Data.FindRecord("Document", "id", id)
+        If record Is Nothing Then Throw New ArgumentException(String.Format("No document has the id {0}.", id), "id")
+        Return record
+    End Function
+
+    ''' <summary>
+    ''' The document's properties as the client saved them: its record replaced (what the client does
+    ''' not send, such as its check-out, is kept), its node renamed.
+    ''' </summary>
+    Private Function SaveDocument(ByVal document As XElement, ByVal caller As CallContext) As Integer
+        Dim id As String = CStr(document.Attribute("id"))
+        Dim existing As XElement = DocumentRecord(id)
+        For Each kept As XAttribute In existing.Attributes().Where(Function(a) document.Attribute(a.Name) Is Nothing).ToList()
+            document.SetAttributeValue(kept.Name, kept.Value)
+        Next
+        Stamp(document, caller, False)
+        existing.ReplaceWith(document)
+        Dim node As XElement = DocumentNode(id)
+        If node IsNot Nothing Then node.SetAttributeValue("name", If(CStr(document.Attribute("title")), ""))
+        _Data.Save()
+        Return CInt(id)
+    End Function
+
+    ''' <summary>The versions of the document, the oldest first.</summary>
+    Private Function Versions(ByVal documentId As String) As List(Of XElement)
+        Return _Data.Records("DocumentVersion").Where(Function(v) CStr(v.Attribute("documentId")) = documentId).
+            OrderBy(Function(v) CInt(If(CStr(v.Attribute("majorVersion")), "0"))).ThenBy(Function(v) CInt(If(CStr(v.Attribute("minorVersion")), "0"))).ToList()
+    End Function
+
+    ''' <summary>
+    ''' Checks the document out to the caller; one another user has checked out stays theirs
+    ''' (the server's refusal).
+    ''' </summary>
+    Private Function CheckOutDocument(ByVal id As String, ByVal caller As CallContext) As String
+        Dim record As XElement = DocumentRecord(id)
+        Dim userId As String = CallerUserId(caller)
+        Dim holder As String = If(CStr(record.Attribute("checkOutToId")), "0")
+        If holder <> "0" AndAlso holder <> userId Then
+            Return ExceptionAnswer("DocumentCheckedOutException", String.Format("The document {0} is checked out by another user.", id), String.Empty)
+        End If
+        SetCheckOut(id, userId)
+        Return ObjectAnswer(record)
+    End Function
+
+    ''' <summary>Who has the document checked out ("0": nobody), on its record and its node.</summary>
+    Private Sub SetCheckOut(ByVal id As String, ByVal userId As String)
+        Dim record As XElement = DocumentRecord(id)
+        record.SetAttributeValue("checkOutToId", If(userId = "0", Nothing, userId))
+        record.SetAttributeValue("checkOutDate", If(userId = "0", Nothing, DateTime.UtcNow.ToString("u")))
+        Dim node As XElement = DocumentNode(id)
+        If node IsNot Nothing Then node.SetAttributeValue("checkedoutto", userId)
+        _Data.Save()
+    End Sub
+
+    ''' <summary>
+    ''' The check-in of the caller's check-out: the uploaded content becomes a new version (a minor
+    ''' one, or the next major one), the active one, with the comment as its description; then the
+    ''' check-out ends unless it is to be kept. The answer is "versionId|messages".
+    ''' </summary>
+    Private Function CheckInDocument(ByVal p As Dictionary(Of String, String), ByVal caller As CallContext) As String
+        Dim id As String = P_(p, "id")
+        Dim record As XElement = DocumentRecord(id)
+        Dim userId As String = CallerUserId(caller)
+        If If(CStr(record.Attribute("checkOutToId")), "0") <> userId Then
+            Return ExceptionAnswer("DocumentNotCheckedOutException", String.Format("The document {0} is not checked out by the user.", id), String.Empty)
+        End If
+        Dim contentPath As String = If(p.ContainsKey("contentPath"), p("contentPath"), String.Empty)
+        Dim content As XElement = _Data.FindRecord("DocumentContent", "path", contentPath)
+        If content Is Nothing Then Throw New ArgumentException("The new version's content was not uploaded.", "contentPath")
+        Dim all As List(Of XElement) = Versions(id)
+        Dim latest As XElement = all.LastOrDefault()
+        Dim major As Integer = If(latest Is Nothing, 0, CInt(latest.Attribute("majorVersion")))
+        Dim minor As Integer = If(latest Is Nothing, 0, CInt(latest.Attribute("minorVersion")))
+        If P_(p, "actionType") = "1" Then
+            major += 1
+            minor = 0
+        Else
+            minor += 1
+        End If
+        For Each version As XElement In all
+            version.SetAttributeValue("active", 0)
+        Next
+        Dim versionId As Integer = _Data.Records("DocumentVersion").Select(Function(v) CInt(v.Attribute("id"))).DefaultIfEmpty(0).Max() + 1
+        Dim user As XElement = _Data.FindUser("userId", userId)
+        Dim newVersion As New XElement("DocumentVersion", New XAttribute("id", versionId), New XAttribute("documentStoreId", If(CStr(record.Attribute("documentStoreId")), "1")),
+                                       New XAttribute("created", DateTime.UtcNow.ToString("u")), New XAttribute("createdBy", userId),
+                                       New XAttribute("createdByName", If(user Is Nothing, "", user.Attribute("account").Value)),
+                                       New XAttribute("documentId", id), New XAttribute("majorVersion", major), New XAttribute("minorVersion", minor),
+                                       New XAttribute("active", 1), New XAttribute("activeDraft", If(major = 0, 1, 0)), New XAttribute("description", P_(p, "comment")),
+                                       New XAttribute("fileSize", content.Attribute("size").Value), New XAttribute("contentPath", contentPath))
+        _Data.AddRecord(newVersion)
+        Dim node As XElement = DocumentNode(id)
+        If node IsNot Nothing Then
+            node.SetAttributeValue("majorVersion", major)
+            node.SetAttributeValue("minorVersion", minor)
+            node.SetAttributeValue("fileSize", content.Attribute("size").Value)
+        End If
+        Stamp(record, caller, False)
+        If P_(p, "keepDocumentCheckedOut") <> "1" AndAlso P_(p, "keepDocumentCheckedOut").ToLowerInvariant() <> "true" Then SetCheckOut(id, "0") Else _Data.Save()
+        Return versionId.ToString() & "|"
+    End Function
+
+#End Region
+
 #Region " Tree "
+
+    ''' <summary>Whether a document under the node id/nodeType (at any depth) is checked out.</summary>
+    Private Function InUse(ByVal id As String, ByVal nodeType As String) As Boolean
+        For Each child As XElement In _Data.Nodes.Where(Function(n) CStr(n.Attribute("parent")) = id AndAlso CStr(n.Attribute("parentNodeType")) = nodeType).ToList()
+            If CStr(child.Attribute("nodeType")) = NODETYPE_DOCUMENT.ToString() AndAlso If(CStr(child.Attribute("checkedoutto")), "0") <> "0" Then Return True
+            If InUse(CStr(child.Attribute("id")), CStr(child.Attribute("nodeType"))) Then Return True
+        Next
+        Return False
+    End Function
+
+    ''' <summary>
+    ''' The record a permission record (tableId, recordId) inherits from: its parent node's (a
+    ''' document, folder, file or unit of the tree); Nothing at the top or for other tables.
+    ''' </summary>
+    Private Function PermissionParent(ByVal tableId As String, ByVal recordId As String) As Tuple(Of String, String)
+        Dim nodeTypes As New Dictionary(Of String, String) From {{"10", "5"}, {"3", "4"}, {"5", "3"}, {"6", "1"}, {"11", "2"}}
+        If Not nodeTypes.ContainsKey(tableId) Then Return Nothing
+        Dim node As XElement = FindNode(recordId, nodeTypes(tableId))
+        If node Is Nothing Then Return Nothing
+        Dim parentTable As String = nodeTypes.FirstOrDefault(Function(kv) kv.Value = CStr(node.Attribute("parentNodeType"))).Key
+        If parentTable Is Nothing Then Return Nothing
+        Return Tuple.Create(parentTable, CStr(node.Attribute("parent")))
+    End Function
 
     Private Function FindNode(ByVal id As String, ByVal nodeType As String) As XElement
         Return _Data.Nodes.FirstOrDefault(Function(n) CStr(n.Attribute("id")) = id AndAlso CStr(n.Attribute("nodeType")) = nodeType)

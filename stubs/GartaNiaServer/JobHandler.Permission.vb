@@ -27,6 +27,9 @@ Partial Public Class JobHandler
     ''' </summary>
     Private Function UserFunctions(ByVal tableId As String, ByVal recordId As String, ByVal userId As String) As IEnumerable(Of Integer)
         Dim given = _Data.Records("AllowableUserPermission").Where(Function(r) CStr(r.Attribute("tableId")) = tableId AndAlso CStr(r.Attribute("recordId")) = recordId AndAlso CStr(r.Attribute("userId")) = userId).ToList()
+        ' A record given no permissions of the user's own has those of its parent in the tree (JobHandler.Documents.vb).
+        Dim parent As Tuple(Of String, String) = If(given.Count = 0, PermissionParent(tableId, recordId), Nothing)
+        If parent IsNot Nothing Then Return UserFunctions(parent.Item1, parent.Item2, userId)
         Dim allowed = given.Where(Function(r) CStr(r.Attribute("allowed")) <> "0").SelectMany(Function(r) RoleFunctions(CStr(r.Attribute("roleId"))))
         Dim denied = given.Where(Function(r) CStr(r.Attribute("allowed")) = "0").SelectMany(Function(r) RoleFunctions(CStr(r.Attribute("roleId"))))
         Return allowed.Except(denied).Distinct().ToList()

@@ -197,7 +197,8 @@ Partial Public Class JobHandler
                 Return RunItemsJob(name, p, caller)
 
             ' ---- the client's document jobs: files, folders, documents and their versions (JobHandler.Documents.vb) ----
-            Case "Save", "FileFolder_Save"
+            Case "Save", "FileFolder_Save", "CreateDocumentFromUploadFileServer", "ServerCacheDocumentSave", "ShowActive", "DocumentVersion_LoadActive", "DocumentVersion_LoadAll",
+                 "DoCheckOut", "ServerDoCheckIn", "UndoCheckOut", "FileFolder_InUse", "UserDefinedMenu_LoadByTypeIdAndType", "LoadByIdNumberSeries"
                 Return RunDocumentJob(name, p, caller)
 
             ' ---- what the user may do on a record (JobHandler.Permission.vb) ----
@@ -283,7 +284,11 @@ Partial Public Class JobHandler
     Private Shared Function ReadParameters(ByVal request As String) As Dictionary(Of String, String)
         Dim result As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
         If String.IsNullOrWhiteSpace(request) Then Return result
-        Dim root As XElement = XElement.Parse(request)
+        ' Values may hold the control characters the client's log entries are joined with.
+        Dim root As XElement
+        Using reader As Xml.XmlReader = Xml.XmlReader.Create(New StringReader(request), New Xml.XmlReaderSettings() With {.CheckCharacters = False})
+            root = XElement.Load(reader)
+        End Using
         For Each param As XElement In root.DescendantsAndSelf("param")
             result(CStr(param.Attribute("name"))) = If(CStr(param.Attribute("value")), String.Empty)
         Next

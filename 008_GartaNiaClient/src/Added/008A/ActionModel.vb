@@ -16,7 +16,7 @@ Namespace ActionModel
     ''' <summary>
     ''' The document jobs: viewing, editing the properties and the permission rules of documents.
     ''' </summary>
-    Public Class DocumentAction
+    Partial Public Class DocumentAction
         Inherits ActionBase
 
         ''' <summary>Why a document may not be shown; None when it may.</summary>
@@ -115,6 +115,8 @@ Namespace ActionModel
         ''' them read only (the view jobs); other jobs are not document form jobs.
         ''' </summary>
         Protected Overrides Function ExecuteJob() As DialogResult
+            Dim jobResult As DialogResult
+            If RunDocumentJob(jobResult) Then Return jobResult
             Dim document As Fundamentals.Model.Document = If(Me.Document, Fundamentals.Model.Document.LoadById(Common.MyApplication.Provider, Id))
             If SkipPermissionCheck = False AndAlso CanViewDocument(document) <> ReasonForbiddenShow.None Then Return DialogResult.Cancel
             Dim canEdit As Boolean = CommonFunctions.DocumentPermission(Id).HasPermission(Fundamentals.Enums.Function.Document_EditProperties)
@@ -299,7 +301,7 @@ Namespace ActionModel
     End Class
 
     ''' <summary>The document version jobs.</summary>
-    Public Class DocumentVersion
+    Partial Public Class DocumentVersion
         Inherits ActionBase
 
         ''' <summary>Whether the document, or the file it lies in, is locked (its versions are then only shown).</summary>

@@ -230,9 +230,9 @@ Namespace UserInterface.Forms
                 If sender Is Nothing Then
                     Return False
                 End If
-                Select Case sender
+                Select Case True
 
-                    Case Me.UploadEmailButton
+                    Case sender Is Me.UploadEmailButton
 
 
                 End Select
