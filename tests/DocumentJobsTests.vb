@@ -176,7 +176,7 @@ Public Module DocumentJobsTry
     End Sub
 
     ''' <summary>The text of the files the client had the system open since the last call (the run's opener records them), each read.</summary>
-    Public Function Opened() As String
+    Public Function OpenedFiles() As String
         Dim record = Environment.GetEnvironmentVariable("DOCUMENTJOBS_OPENED")
         If record Is Nothing OrElse Not File.Exists(record) Then Return "(nothing)"
         Dim paths = File.ReadAllLines(record).Where(Function(l) l.Length > 0).ToList()
@@ -203,13 +203,13 @@ Public Module DocumentJobsTry
     Private Sub OpenDocument(explorer As Form)
         SelectDocument(explorer, "Merger plan", "Example Ltd", "Legal", "2026-0003 Merger")
         Click(explorer, "ShowVersionButtonItem")
-        Console.WriteLine("opened: " & WaitForText(AddressOf Opened, "Merger plan"))
+        Console.WriteLine("opened: " & WaitForText(AddressOf OpenedFiles, "Merger plan"))
     End Sub
 
     Private Sub CheckOutDocument(explorer As Form)
         SelectDocument(explorer, "Merger plan", "Example Ltd", "Legal", "2026-0003 Merger")
         Click(explorer, "CheckOutButtonItem")
-        Console.WriteLine("checked out: " & WaitForText(AddressOf Opened, "Merger plan"))
+        Console.WriteLine("checked out: " & WaitForText(AddressOf OpenedFiles, "Merger plan"))
     End Sub
 
     ''' <summary>The check-out file edited, then checked in as a new version through the check-in dialog, then opened again.</summary>
@@ -237,7 +237,7 @@ Public Module DocumentJobsTry
     Private Sub UndoCheckOut(explorer As Form)
         SelectDocument(explorer, "Merger plan", "Example Ltd", "Legal", "2026-0003 Merger")
         Click(explorer, "CheckOutButtonItem")
-        WaitForText(AddressOf Opened, "Merger plan")
+        WaitForText(AddressOf OpenedFiles, "Merger plan")
         explorer.BeginInvoke(New MethodInvoker(Sub() explorer.GetType().GetMethod("Document_UndoCheckOut", Flags).Invoke(explorer, {Member(explorer, "OUItem"), Tree(explorer), Member(explorer, "OUTreeExplorer")})))
         Dim dialog = WaitFor("CheckInUndoCheckOut")
         OnUi(dialog, Sub() CType(Member(dialog, "_OkButton"), Button).PerformClick())
@@ -258,28 +258,6 @@ Public Module DocumentJobsTry
 #End Region
 
 #Region " Helpers "
-
-    ''' <summary>Runs work on the UI thread of control and waits for it.</summary>
-    Public Sub OnUi(control As Control, work As Action)
-        control.Invoke(New MethodInvoker(Sub() work()))
-    End Sub
-
-    Public Function OnUi(Of T)(control As Control, work As Func(Of T)) As T
-        Return CType(control.Invoke(work), T)
-    End Function
-
-    ''' <summary>A field or property of target by name (the designer's WithEvents fields are properties).</summary>
-    Public Function Member(target As Object, name As String) As Object
-        Dim type = target.GetType()
-        While type IsNot Nothing
-            Dim p = type.GetProperty(name, Flags Or BindingFlags.DeclaredOnly)
-            If p IsNot Nothing Then Return p.GetValue(target)
-            Dim f = type.GetField(name, Flags Or BindingFlags.DeclaredOnly)
-            If f IsNot Nothing Then Return f.GetValue(target)
-            type = type.BaseType
-        End While
-        Throw New MissingMemberException(target.GetType().Name, name)
-    End Function
 
     ''' <summary>Clicks the ribbon button of the main window without waiting (its job may open a modal window).</summary>
     Public Sub Click(explorer As Form, buttonName As String)

@@ -20,8 +20,8 @@ Public Class ExplorerTests
             Dim output = ExplorerTry.RunInOwnProcess(port, "explorer")
             Assert.Contains("tree: Example Ltd", output)
             Assert.Contains("children of Example Ltd: Legal, Finance", output)
-            Assert.Contains("children of Finance: 2026-0002 Annual accounts", output)
-            Assert.Contains("documents of 2026-0002 Annual accounts: Balance sheet", output)
+            Assert.Contains("children of Contracts: 2026-0001 Office lease", output)
+            Assert.Contains("documents of 2026-0001 Office lease: Lease agreement, Floor plan", output)
         Finally
             If Not server.HasExited Then server.Kill()
         End Try
@@ -52,6 +52,28 @@ Public Module ExplorerTry
     End Function
 
     ''' <summary>Starts this assembly with the job on the stand-in's port; what it printed.</summary>
+    ''' <summary>Runs work on the UI thread of control and waits for it.</summary>
+    Public Sub OnUi(control As Control, work As Action)
+        control.Invoke(New MethodInvoker(Sub() work()))
+    End Sub
+
+    Public Function OnUi(Of T)(control As Control, work As Func(Of T)) As T
+        Return CType(control.Invoke(work), T)
+    End Function
+
+    ''' <summary>A field or property of target by name (the designer's WithEvents fields are properties).</summary>
+    Public Function Member(target As Object, name As String) As Object
+        Dim type = target.GetType()
+        While type IsNot Nothing
+            Dim p = type.GetProperty(name, Flags Or BindingFlags.DeclaredOnly)
+            If p IsNot Nothing Then Return p.GetValue(target)
+            Dim f = type.GetField(name, Flags Or BindingFlags.DeclaredOnly)
+            If f IsNot Nothing Then Return f.GetValue(target)
+            type = type.BaseType
+        End While
+        Throw New MissingMemberException(target.GetType().Name, name)
+    End Function
+
     Public Function RunInOwnProcess(port As Integer, job As String) As String
         Dim info As New ProcessStartInfo("mono", $"""{GetType(ExplorerTry).Assembly.Location}"" {job} {port}") With {
             .UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = Path.GetDirectoryName(GetType(ExplorerTry).Assembly.Location)}
@@ -110,8 +132,8 @@ Public Module ExplorerTry
             Dim tree = CType(explorer.GetType().GetProperty("OUTree", Flags).GetValue(explorer), DevComponents.AdvTree.AdvTree)
             Dim root = CType(explorer.Invoke(New Func(Of Object)(Function() tree.Nodes(0))), DevComponents.AdvTree.Node)
             Console.WriteLine("tree: " & root.Text)
-            Dim finance = ShowChildren(explorer, root, "Finance")
-            Dim file = ShowChildren(explorer, finance, "2026-0002 Annual accounts")
+            Dim legal = ShowChildren(explorer, root, "Legal")
+            Dim file = ShowChildren(explorer, ShowChildren(explorer, legal, "Contracts"), "2026-0001 Office lease")
             explorer.Invoke(New MethodInvoker(Sub() tree.SelectedNode = file))
             Threading.Thread.Sleep(5000)
             Dim grid As Object = explorer.GetType().GetProperty("OUTreeExplorer", Flags).GetValue(explorer)

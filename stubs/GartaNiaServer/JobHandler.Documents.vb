@@ -39,9 +39,6 @@ Partial Public Class JobHandler
                 Return String.Empty
             Case "LoadByIdNumberSeries"
                 Return ObjectAnswer(_Data.FindRecord("NumberSeries", "numberSeriesId", P_(p, "numberSeriesId")))
-            Case "UserDefinedMenu_LoadByTypeIdAndType"
-                ' The user-defined menu of a file or document type (none where the data holds none).
-                Return ObjectAnswer(_Data.Records("UserDefinedMenu").FirstOrDefault(Function(r) CStr(r.Attribute("typeId")) = P_(p, "typeId") AndAlso CStr(r.Attribute("nodeType")) = P_(p, "nodeType")))
             Case "FileFolder_InUse"
                 ' Whether a document in the folder (or its sub folders) is checked out.
                 Return InUse(P_(p, "fileFolderId"), NODETYPE_FILEFOLDER.ToString()).ToString()

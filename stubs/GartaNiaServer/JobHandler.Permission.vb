@@ -1,9 +1,13 @@
-' Stands in for the permission jobs of the GartaNia application server that the client sends to learn
+﻿' Stands in for the permission jobs of the GartaNia application server that the client sends to learn
 ' what the user may do on a record (a file, a file folder ...): the functions of the roles the data's
 ' AllowableUserPermission records give that user on that record (tableId, recordId), read from the
-' roles' function lists (OrganizationalRole elements, the model's element form). A role given with
+' roles' function lists (OrganizationalRole elements, the model's element form); a document without
+' permissions of its own has those of its file. A role given with
 ' allowed="0" takes its functions away again. What the data does not hold is not granted.
 Partial Public Class JobHandler
+
+    Private Const TABLE_FILE As String = "5"
+    Private Const TABLE_DOCUMENT As String = "10"
 
     ''' <summary>
     ''' The permission job of RunJob's Select.

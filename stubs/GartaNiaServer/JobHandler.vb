@@ -136,6 +136,8 @@ Partial Public Class JobHandler
 
             ' ---- the organisation tree, files and documents ----
             Case "NodeBase_LoadTreeLevel"
+                Dim addressBookLevel As IEnumerable(Of XElement) = AddressBookTreeLevel(p)
+                If addressBookLevel IsNot Nothing Then Return ListAnswer(addressBookLevel)
                 Return ListAnswer(TreeLevel(CInt(P_(p, "parentId")), CInt(P_(p, "parentType")), P_(p, "showDocuments") = "1"))
             Case "NodeBase_LoadByIdAndType"
                 Return ObjectAnswer(WithHasChildren(_Data.Nodes.FirstOrDefault(Function(n) CStr(n.Attribute("id")) = P_(p, "id") AndAlso CStr(n.Attribute("nodeType")) = P_(p, "nodeType")), True))
@@ -189,17 +191,46 @@ Partial Public Class JobHandler
             Case "User_LoadAll", "LoadThumbLinkedPictureByRecordId", "Load_DigitalPostSenderSystems_10716001", "LoadAllByUserId",
                  "CustomSendTo_Command_LoadAllByCurrentUserId", "SearchCriteria_LoadByType",
                  "Feature_LoadShownFeatures", "Feature_MarkFeatureShown", "AlertGetAlerts", "Alert_GetActiveDesktopAlertsCount",
-                 "LoadMostRecentlyUsedDocumentsAndFiles", "LoadMostRecentlyUsedDocuments", "UserDefinedMenu_LoadGlobalMenu"
+                 "LoadMostRecentlyUsedDocumentsAndFiles", "LoadMostRecentlyUsedDocuments", "UserDefinedMenu_LoadGlobalMenu", "UserDefinedMenu_LoadByTypeIdAndType"
                 Return RunExplorerJob(name, p, caller)
 
             ' ---- the items of the explorer grid under a tree node (JobHandler.Items.vb) ----
             Case "GetOrganizationHierachyByParent"
                 Return RunItemsJob(name, p, caller)
 
+            ' ---- the search: quick search, search tab, saved searches, contacts (JobHandler.Search.vb) ----
+            Case "GetOrganizationHierachySearch", "LoadDtSearchQueryValidationRuleAll", "Save_PreferencesPerUser", "NodeBase_GetTreePath",
+                 "LogUsageString", "ExplorerView_LoadByNodeType", "Search_PerformSearch", "Search_Criteria_LoadAllSharedForCurrentUser",
+                 "ExplorerView_LoadById", "Contact_Search", "LoadFilesByNumber"
+                Return RunSearchJob(name, p, caller)
             ' ---- the client's document jobs: files, folders, documents and their versions (JobHandler.Documents.vb) ----
             Case "Save", "FileFolder_Save", "CreateDocumentFromUploadFileServer", "ServerCacheDocumentSave", "ShowActive", "DocumentVersion_LoadActive", "DocumentVersion_LoadAll",
-                 "DoCheckOut", "ServerDoCheckIn", "UndoCheckOut", "FileFolder_InUse", "UserDefinedMenu_LoadByTypeIdAndType", "LoadByIdNumberSeries"
+                 "DoCheckOut", "ServerDoCheckIn", "UndoCheckOut", "FileFolder_InUse", "LoadByIdNumberSeries"
                 Return RunDocumentJob(name, p, caller)
+            ' ---- the address book: contact types, contacts, groups, letter mailing lists (JobHandler.AddressBook.vb) ----
+            Case "ExplorerView_LoadByType", "ExplorerView_LoadById", "UserDefinedMenu_LoadByTypeIdAndType", "ExplorerViewUserRelation_GetRelationForUserAndNode", "ExplorerViewUserRelation_Save", "LoadAllContactType", "LoadAllInUseContactType", "Contact_LoadByContactTypeId", "Contact_LoadById", "Contact_LoadPersonsByCompanyId",
+                 "Contact_LoadPrimaryPersonByCompanyId", "Contact_InUse", "Contact_Save", "Contact_Delete", "Contact_MultipleDelete", "DisableContact", "EnableContact",
+                 "AttachPersonToCompany", "DeleteCompanyPersonRelation", "EnablePrimaryContact", "DisablePrimaryContact",
+                 "Group_Model_LoadById", "User_LoadUsersByGroupId", "User_LoadByGroupId", "Group_CheckName", "Group_Save", "Group_AddUser", "Group_RemoveUser", "Group_Delete"
+                Return RunAddressBookJob(name, p, caller)
+            ' ---- the other tabs: tasks, alerts and subscriptions, agenda, journal, digital post, mail lists, publishing (JobHandler.Tabs.vb) ----
+            Case "LoadAllNotificationsByType", "LoadAllNotificationsByTypeAndUser", "LoadAllNotificationsByList", "LoadNotificationById", "SaveNotification",
+                 "DeleteNotification", "MoveTask", "TaskList_LoadById", "TaskList_Save", "TaskType_LoadById", "UserInformation_LoadById", "Group_LoadGroupsByUserIdWithParents",
+                 "JobSubscriptionSave", "JobSubscriptionLoadByObject", "JobSubscriptionGetAllByObject", "JobSubscriptionDelete",
+                 "Alert_LoadActive", "Alert_LoadNew", "AlertLoadActiveDesktopAlerts", "Alert_LoadCompleted", "Alert_LoadById", "Alert_Save", "Alert_Complete", "Alert_Delete",
+                 "Agenda_CommitteeSave", "Agenda_CommitteeLoadById", "Agenda_MeetingSave", "Agenda_MeetingLoadById", "Agenda_Meeting_LoadByCommitteeId",
+                 "Agenda_MeetingLoadUpcoming", "Agenda_MeetingLoadCompleted", "Agenda_CommitteeMemberLoadByCommitteeId", "AgendaItem_Save", "AgendaItem_LoadById", "GartaNia_Fundamentals_Provider_AgendaAttachment_Save",
+                 "GartaNia_Fundamentals_Provider_AgendaAttachment_LoadById", "GartaNia_Fundamentals_Provider_AgendaAttachment_LoadByAgendaItemId",
+                 "GetOrganizationHierachyByItemId", "LoadSearchQuery", "LoadMessagesByShipmentId"
+                Return RunTabsJob(name, p, caller)
+            ' ---- the administration windows: users, units, types, currencies, labels, menus, logs ... (JobHandler.Administration.vb) ----
+            Case "User_Save", "OrganizationalUnitLoadLevel", "OrganizationalUnitSave", "DocumentType_Save", "Currency_Command_LoadAll", "Currency_Command_Save",
+                 "LocalizationLabelSaveAllManualLabel", "LocalizationLabelSaveByAlias", "UserDefinedMenu_LoadByType", "UserDefinedMenu_Save",
+                 "LoadAllReports", "SaveReport", "WebHook_Save", "APIApplication_Save", "LoadAllCaseArchiveMappings", "SaveCaseArchiveMapping",
+                 "SearchCriteria_Save", "UserMobile_LoadAll", "UserMobile_Expire", "LoadLog", "SaveLog", "Log_Search_LoadLog", "PermissionLogLoadPermissionLog",
+                 "Save_PreferencesPerUser", "EmailAddress_Model_LoadByParent", "EmailAddress_Model_SaveList", "LoadLinkedPictureByRecordId",
+                 "SaveLinkedPicture", "SaveThumbLinkedPicture", "DeleteLinkedPictureByRecordId"
+                Return RunAdministrationJob(name, p, caller)
 
             ' ---- what the user may do on a record (JobHandler.Permission.vb) ----
             Case "LoadPermission", "HasPermission"

@@ -112,9 +112,11 @@ Namespace ActionModel
 
         ''' <summary>
         ''' Edits the properties of the document Id (DocumentShowDetail and the edit jobs) or shows
-        ''' them read only (the view jobs); other jobs are not document form jobs.
+        ''' them read only (the view jobs); other jobs are not document form jobs. A new agenda
+        ''' item (a document of a meeting) is the agenda's job.
         ''' </summary>
         Protected Overrides Function ExecuteJob() As DialogResult
+            If Job = Fundamentals.Enums.Job.AddToDictionaryDualNode Then Return AgendaAction.NewAgendaItem(Me)
             Dim jobResult As DialogResult
             If RunDocumentJob(jobResult) Then Return jobResult
             Dim document As Fundamentals.Model.Document = If(Me.Document, Fundamentals.Model.Document.LoadById(Common.MyApplication.Provider, Id))
@@ -131,20 +133,25 @@ Namespace ActionModel
     Partial Public Class ContactAction
         Inherits ActionBase
 
-        ''' <summary>Whether the current user has the address book function on contacts of the contact type.</summary>
+        ''' <summary>
+        ''' Whether the current user has the address book function on contacts of the contact type:
+        ''' by the contact type's permissions, or by the user's module roles when the address book
+        ''' uses those (Contact.HasABPermission decides, as for the main window's ribbon).
+        ''' </summary>
         Public Shared Function HasABPermission(contactTypeId As Integer, func As Function_AB) As Boolean
             Dim provider As Fundamentals.Model.Provider = Common.MyApplication.Provider
             If provider Is Nothing Then Return False
-            Dim permission As Fundamentals.Model.Permission.PermissionHashTable = Fundamentals.Model.Permission.Permission.LoadPermission(provider, Fundamentals.Enums.TableId.ContactType, contactTypeId)
-            If permission Is Nothing Then Return False
+            Dim permission As Fundamentals.Model.Permission.PermissionHashTable = Fundamentals.Model.Permission.Permission.LoadPermission(provider, Fundamentals.Enums.TableId.AB_ContactType, contactTypeId)
+            Dim abFunction As Fundamentals.Enums.Function
             Select Case func
                 Case Function_AB.EditContact
-                    Return permission.HasPermission(Fundamentals.Enums.Function.AB_ModifyContacts)
+                    abFunction = Fundamentals.Enums.Function.AB_ModifyContacts
                 Case Function_AB.ViewDisabledContact
-                    Return permission.HasPermission(Fundamentals.Enums.Function.AB_ViewDisabledContacts)
+                    abFunction = Fundamentals.Enums.Function.AB_ViewDisabledContacts
                 Case Else
-                    Return permission.HasPermission(Fundamentals.Enums.Function.AB_ViewContacts)
+                    abFunction = Fundamentals.Enums.Function.AB_ViewContacts
             End Select
+            Return Fundamentals.Model.AddressBook.Contact.HasABPermission(permission, CommonFunctions.GeneralPermission, abFunction)
         End Function
     End Class
 
@@ -231,7 +238,7 @@ Namespace ActionModel
     End Class
 
     ''' <summary>The task list jobs.</summary>
-    Public Class TaskListAction
+    Partial Public Class TaskListAction
         Inherits ActionBase
     End Class
 
@@ -241,7 +248,7 @@ Namespace ActionModel
     End Class
 
     ''' <summary>The letter mailing list jobs.</summary>
-    Public Class LetterMailingListAction
+    Partial Public Class LetterMailingListAction
         Inherits ActionBase
     End Class
 
@@ -256,12 +263,12 @@ Namespace ActionModel
     End Class
 
     ''' <summary>The agenda jobs.</summary>
-    Public Class AgendaAction
+    Partial Public Class AgendaAction
         Inherits ActionBase
     End Class
 
     ''' <summary>The digital post jobs.</summary>
-    Public Class DigitalPostAction
+    Partial Public Class DigitalPostAction
         Inherits ActionBase
     End Class
 
@@ -276,7 +283,7 @@ Namespace ActionModel
     End Class
 
     ''' <summary>The alert jobs.</summary>
-    Public Class AlertAction
+    Partial Public Class AlertAction
         Inherits ActionBase
     End Class
 
