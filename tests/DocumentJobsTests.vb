@@ -1,4 +1,4 @@
-Imports System.IO
+﻿Imports System.IO
 Imports System.Reflection
 Imports System.Windows.Forms
 
@@ -67,6 +67,19 @@ Public Class DocumentJobsTests
         Assert.Equal("102", CStr(folder.Attribute("FileID")))
         Assert.Contains("again: children of 2026-0003 Merger: Correspondence", _Run.Again)
     End Sub
+
+    <Fact>
+    Public Sub Properties_OpenOnTheMetadataOfADocumentOfTheTree()
+        Assert.Contains("properties window: @General_Document - GartaNia 2026: The lease of the office premises / @General_Description / Lease agreement", _Run.Output)
+    End Sub
+
+    <Fact>
+    Public Sub ImportDocument_SavesTheLocalFileAsADocumentOfTheFileAndItsMetadataEdited()
+        Assert.Contains("document imported: documents of 2026-0003 Merger: Correspondence, Merger plan", _Run.Output)
+        Dim document = _Run.Records("Document").Single(Function(d) CStr(d.Attribute("title")) = "Merger plan")
+        Assert.Equal(Tuple.Create("102", "Steps and dates of the merger"), Tuple.Create(CStr(document.Attribute("fileId")), CStr(document.Attribute("description"))))
+        Assert.Contains("again: documents of 2026-0003 Merger: Correspondence, Merger plan", _Run.Again)
+    End Sub
 End Class
 
 ''' <summary>The jobs, one after another in the main window; a line for each finding.</summary>
@@ -79,6 +92,7 @@ Public Module DocumentJobsTry
             New KeyValuePair(Of String, Action(Of Form))("EmptyFileName", AddressOf EmptyFileName),
             New KeyValuePair(Of String, Action(Of Form))("CreateFile", AddressOf CreateFile),
             New KeyValuePair(Of String, Action(Of Form))("CreateFolder", AddressOf CreateFolder),
+            New KeyValuePair(Of String, Action(Of Form))("ShowProperties", AddressOf ShowProperties),
             New KeyValuePair(Of String, Action(Of Form))("ImportDocument", AddressOf ImportDocument),
             New KeyValuePair(Of String, Action(Of Form))("EditProperties", AddressOf EditProperties),
             New KeyValuePair(Of String, Action(Of Form))("OpenDocument", AddressOf OpenDocument),
@@ -144,6 +158,16 @@ Public Module DocumentJobsTry
         Console.WriteLine("folder created: " & Children(explorer, SelectNode(explorer, "Example Ltd", "Legal", "2026-0003 Merger")))
     End Sub
 
+    ''' <summary>The properties window of a document of the tree, opened from the ribbon on its metadata.</summary>
+    Private Sub ShowProperties(explorer As Form)
+        SelectDocument(explorer, "Lease agreement", "Example Ltd", "Legal", "Contracts", "2026-0001 Office lease")
+        Click(explorer, "PropertiesButtonItem")
+        Dim host = WaitFor("DocumentBaseHost")
+        Console.WriteLine("properties window: " & OnUi(host, Function() host.Text & ": " & ExplorerTry.Texts(host)))
+        OnUi(host, Sub() host.Close())
+        WaitClosed(host)
+    End Sub
+
     ''' <summary>A local file of this run's work folder with the text.</summary>
     Public Function LocalFile(name As String, text As String) As String
         Dim folder = Path.Combine(Path.GetTempPath(), "DocumentJobsTry")
@@ -175,14 +199,19 @@ Public Module DocumentJobsTry
                        End Sub)
     End Sub
 
-    ''' <summary>The text of the files the client had the system open since the last call (the run's opener records them), each read.</summary>
+    ''' <summary>
+    ''' The file the client fetched to the local work folder and had the system open, with its text:
+    ''' the system here (Mono) has no program to open a document with, so the client's own message
+    ''' names the file; it is closed. "(nothing)" while no such message shows.
+    ''' </summary>
     Public Function OpenedFiles() As String
-        Dim record = Environment.GetEnvironmentVariable("DOCUMENTJOBS_OPENED")
-        If record Is Nothing OrElse Not File.Exists(record) Then Return "(nothing)"
-        Dim paths = File.ReadAllLines(record).Where(Function(l) l.Length > 0).ToList()
-        File.Delete(record)
-        _LastOpened = paths.LastOrDefault()
-        Return String.Join(" | ", paths.Select(Function(p) Path.GetFileName(p) & " = " & File.ReadAllText(p)))
+        Dim box = Application.OpenForms.Cast(Of Form)().ToList().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
+        If box Is Nothing Then Return "(nothing)"
+        Dim opened = FormText(box).Split(ControlChars.Lf).Last().Trim()
+        If Not File.Exists(opened) Then Return "(nothing)"
+        OnUi(box, Sub() box.Close())
+        _LastOpened = opened
+        Return Path.GetFileName(opened) & " = " & File.ReadAllText(opened)
     End Function
 
     Private _LastOpened As String
@@ -368,5 +397,6 @@ Public Module DocumentJobsAgainTry
     Public Sub Run(explorer As Form)
         Console.WriteLine("again: " & DocumentJobsTry.Children(explorer, DocumentJobsTry.SelectNode(explorer, "Example Ltd", "Legal")))
         Console.WriteLine("again: " & DocumentJobsTry.Children(explorer, DocumentJobsTry.SelectNode(explorer, "Example Ltd", "Legal", "2026-0003 Merger")))
+        Console.WriteLine("again: " & DocumentJobsTry.WaitForText(Function() DocumentJobsTry.GridItems(explorer), "Merger plan"))
     End Sub
 End Module

@@ -24,7 +24,7 @@ Namespace UserInterface.OU
         Public Property TypeId As Integer
         Public Property TypeName As String
         Public Property TableId As TableId
-        Public Property Extension As String
+        Public Property Extension As String = String.Empty
         Public Property ReadOnlyExtension As Boolean
         Public Property DocumentType As Global.GartaNia.Fundamentals.Enums.DocumentType
         Public Property MajorVersion As Integer
