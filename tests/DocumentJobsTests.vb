@@ -80,6 +80,41 @@ Public Class DocumentJobsTests
         Assert.Equal(Tuple.Create("102", "Steps and dates of the merger"), Tuple.Create(CStr(document.Attribute("fileId")), CStr(document.Attribute("description"))))
         Assert.Contains("again: documents of 2026-0003 Merger: Correspondence, Merger plan", _Run.Again)
     End Sub
+
+    <Fact>
+    Public Sub CreateRegistration_SavesANewDocumentInTheFolder()
+        Assert.Contains("document registered: documents of Correspondence: Board minutes", _Run.Output)
+        Dim document = _Run.Records("Document").Single(Function(d) CStr(d.Attribute("title")) = "Board minutes")
+        Assert.Equal(Tuple.Create("1", "4", "102"), Tuple.Create(CStr(document.Attribute("parentId")), CStr(document.Attribute("parentType")), CStr(document.Attribute("fileId"))))
+        Assert.Contains("again: documents of Correspondence: Board minutes", _Run.Again)
+    End Sub
+
+    <Fact>
+    Public Sub OpenCheckOutCheckIn_FetchTheContentAndSaveTheNewVersionThatIsFetchedBackEqual()
+        Assert.Contains("opened: Merger plan.txt = Plan of the merger, first version", _Run.Output)
+        Assert.Contains("checked out: Merger plan.txt = Plan of the merger, first version", _Run.Output)
+        Assert.Contains("opened: Merger plan.txt = Plan of the merger, second version", _Run.Output)
+        Assert.Matches("versions: 1\.1 \* [^|]+ demo Dates agreed \| 1\.0 ", _Run.Output)
+        Dim document = _Run.Records("Document").Single(Function(d) CStr(d.Attribute("title")) = "Merger plan")
+        Assert.Equal(2, _Run.Records("DocumentVersion").Count(Function(v) CStr(v.Attribute("documentId")) = CStr(document.Attribute("id"))))
+        ' The undone check-out (UndoCheckOut) leaves the document free and its versions as they were.
+        Assert.Null(document.Attribute("checkOutToId"))
+    End Sub
+
+    <Fact>
+    Public Sub CheckIn_OfADocumentTheOtherUserHasCheckedOutIsRefusedAndNothingIsSaved()
+        Assert.Contains("check-in refused: @Document_CheckedOutWantToSeeReadOnlyVersion", _Run.Output)
+        Assert.Equal("2", CStr(_Run.Records("Document").Single(Function(d) CStr(d.Attribute("id")) = "1003").Attribute("checkOutToId")))
+        Assert.Equal(1, _Run.Records("DocumentVersion").Count(Function(v) CStr(v.Attribute("documentId")) = "1003"))
+    End Sub
+
+    <Fact>
+    Public Sub DeleteDocument_MovesItToTheRecycleBin()
+        Assert.Contains("deleted: documents of 2026-0001 Office lease: Lease agreement, Draft lease amendment", _Run.Output)
+        Dim document = _Run.Records("Document").Single(Function(d) CStr(d.Attribute("id")) = "1001")
+        Assert.Equal(Tuple.Create("1", "100"), Tuple.Create(CStr(document.Attribute("deleted")), CStr(document.Attribute("deletedRefNodeId"))))
+        Assert.Contains("again: documents of 2026-0001 Office lease: Lease agreement, Draft lease amendment", _Run.Again)
+    End Sub
 End Class
 
 ''' <summary>The jobs, one after another in the main window; a line for each finding.</summary>
@@ -95,12 +130,14 @@ Public Module DocumentJobsTry
             New KeyValuePair(Of String, Action(Of Form))("ShowProperties", AddressOf ShowProperties),
             New KeyValuePair(Of String, Action(Of Form))("ImportDocument", AddressOf ImportDocument),
             New KeyValuePair(Of String, Action(Of Form))("EditProperties", AddressOf EditProperties),
+            New KeyValuePair(Of String, Action(Of Form))("CreateRegistration", AddressOf CreateRegistration),
             New KeyValuePair(Of String, Action(Of Form))("OpenDocument", AddressOf OpenDocument),
             New KeyValuePair(Of String, Action(Of Form))("CheckOutDocument", AddressOf CheckOutDocument),
             New KeyValuePair(Of String, Action(Of Form))("CheckInDocument", AddressOf CheckInDocument),
             New KeyValuePair(Of String, Action(Of Form))("VersionHistory", AddressOf VersionHistory),
             New KeyValuePair(Of String, Action(Of Form))("UndoCheckOut", AddressOf UndoCheckOut),
-            New KeyValuePair(Of String, Action(Of Form))("CheckInOfAnotherUsersDocument", AddressOf CheckInOfAnotherUsersDocument)}
+            New KeyValuePair(Of String, Action(Of Form))("CheckInOfAnotherUsersDocument", AddressOf CheckInOfAnotherUsersDocument),
+            New KeyValuePair(Of String, Action(Of Form))("DeleteDocument", AddressOf DeleteDocument)}
         For Each job In jobs
             Try
                 job.Value.Invoke(explorer)
@@ -185,6 +222,20 @@ Public Module DocumentJobsTry
         OnUi(host, Sub() SaveButton(host.Controls.OfType(Of Control)().First(Function(c) c.GetType().Name = "DocumentFormDesign")).PerformClick())
         WaitClosed(host)
         Console.WriteLine("document imported: " & WaitForText(Function() GridItems(explorer), "Merger plan"))
+    End Sub
+
+    ''' <summary>A document registration (a document of the default type, without content) made in a folder from the ribbon.</summary>
+    Private Sub CreateRegistration(explorer As Form)
+        SelectNode(explorer, "Example Ltd", "Legal", "2026-0003 Merger", "Correspondence")
+        Click(explorer, "DocumentRegistrationButtonItem")
+        Dim host = WaitFor("DocumentBaseHost")
+        OnUi(host, Sub()
+                       Dim design = host.Controls.OfType(Of Control)().First(Function(c) c.GetType().Name = "DocumentFormDesign")
+                       CType(Member(design, "_TitleBox"), TextBox).Text = "Board minutes"
+                       SaveButton(design).PerformClick()
+                   End Sub)
+        WaitClosed(host)
+        Console.WriteLine("document registered: " & WaitForText(Function() GridItems(explorer), "Board minutes"))
     End Sub
 
     ''' <summary>Selects the row named name in the explorer grid of the tree node at path (the grid gets the focus).</summary>
@@ -272,6 +323,15 @@ Public Module DocumentJobsTry
         OnUi(dialog, Sub() CType(Member(dialog, "_OkButton"), Button).PerformClick())
         WaitClosed(dialog)
         OpenDocument(explorer)
+    End Sub
+
+    ''' <summary>A document deleted from the ribbon (the user confirms) goes to the recycle bin: the file no longer lists it.</summary>
+    Private Sub DeleteDocument(explorer As Form)
+        SelectDocument(explorer, "Floor plan", "Example Ltd", "Legal", "Contracts", "2026-0001 Office lease")
+        Click(explorer, "DeleteButtonItem")
+        Dim box = WaitFor("MessageBoxForm")
+        OnUi(box, Sub() box.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "Yes").PerformClick())
+        Console.WriteLine("deleted: " & WaitForText(Function() GridItems(explorer), "Lease agreement, Draft lease amendment"))
     End Sub
 
     ''' <summary>A check-in of a document the other user has checked out: the client's message, nothing saved.</summary>
@@ -398,5 +458,9 @@ Public Module DocumentJobsAgainTry
         Console.WriteLine("again: " & DocumentJobsTry.Children(explorer, DocumentJobsTry.SelectNode(explorer, "Example Ltd", "Legal")))
         Console.WriteLine("again: " & DocumentJobsTry.Children(explorer, DocumentJobsTry.SelectNode(explorer, "Example Ltd", "Legal", "2026-0003 Merger")))
         Console.WriteLine("again: " & DocumentJobsTry.WaitForText(Function() DocumentJobsTry.GridItems(explorer), "Merger plan"))
+        DocumentJobsTry.SelectNode(explorer, "Example Ltd", "Legal", "2026-0003 Merger", "Correspondence")
+        Console.WriteLine("again: " & DocumentJobsTry.WaitForText(Function() DocumentJobsTry.GridItems(explorer), "Board minutes"))
+        DocumentJobsTry.SelectNode(explorer, "Example Ltd", "Legal", "Contracts", "2026-0001 Office lease")
+        Console.WriteLine("again: " & DocumentJobsTry.WaitForText(Function() DocumentJobsTry.GridItems(explorer), "Lease agreement"))
     End Sub
 End Module

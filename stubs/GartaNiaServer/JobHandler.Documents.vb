@@ -39,6 +39,12 @@ Partial Public Class JobHandler
                 Return String.Empty
             Case "LoadByIdNumberSeries"
                 Return ObjectAnswer(_Data.FindRecord("NumberSeries", "numberSeriesId", P_(p, "numberSeriesId")))
+            Case "FileFolder_LoadById"
+                Return ObjectAnswer(_Data.FindRecord("FileFolder", "id", P_(p, "id")))
+            Case "DeleteDocument"
+                Return DeleteDocument(P_(p, "id"), caller).ToString()
+            Case "WebServiceRestoreDocument"
+                Return RestoreDocument(P_(p, "documentId")).ToString()
             Case "FileFolder_InUse"
                 ' Whether a document in the folder (or its sub folders) is checked out.
                 Return InUse(P_(p, "fileFolderId"), NODETYPE_FILEFOLDER.ToString()).ToString()
@@ -149,10 +155,12 @@ Partial Public Class JobHandler
 
     ''' <summary>
     ''' The document's properties as the client saved them: its record replaced (what the client does
-    ''' not send, such as its check-out, is kept), its node renamed.
+    ''' not send, such as its check-out, is kept), its node renamed. A new document (id 0, a
+    ''' registration without content) gets the next id, its record and its node under its parent.
     ''' </summary>
     Private Function SaveDocument(ByVal document As XElement, ByVal caller As CallContext) As Integer
         Dim id As String = CStr(document.Attribute("id"))
+        If id = "0" Then Return AddDocument(document, caller)
         Dim existing As XElement = DocumentRecord(id)
         For Each kept As XAttribute In existing.Attributes().Where(Function(a) document.Attribute(a.Name) Is Nothing).ToList()
             document.SetAttributeValue(kept.Name, kept.Value)
@@ -163,6 +171,22 @@ Partial Public Class JobHandler
         If node IsNot Nothing Then node.SetAttributeValue("name", If(CStr(document.Attribute("title")), ""))
         _Data.Save()
         Return CInt(id)
+    End Function
+
+    Private Function AddDocument(ByVal document As XElement, ByVal caller As CallContext) As Integer
+        Dim id As Integer = _Data.Nodes.Concat(_Data.Records("RecycleBinItem").Elements()).Where(Function(n) CStr(n.Attribute("nodeType")) = NODETYPE_DOCUMENT.ToString()).
+                                  Select(Function(n) CInt(n.Attribute("id"))).DefaultIfEmpty(0).Max() + 1
+        document.SetAttributeValue("id", id)
+        document.SetAttributeValue("guid", Guid.NewGuid().ToString())
+        Stamp(document, caller, True)
+        _Data.AddRecord(document)
+        _Data.AddNode(New XElement("Document", New XAttribute("id", id), New XAttribute("name", If(CStr(document.Attribute("title")), "")),
+                                   New XAttribute("parent", CStr(document.Attribute("parentId"))), New XAttribute("parentNodeType", CStr(document.Attribute("parentType"))),
+                                   New XAttribute("nodeType", NODETYPE_DOCUMENT), New XAttribute("checkedoutto", 0), New XAttribute("extension", If(CStr(document.Attribute("extension")), "").TrimStart("."c)),
+                                   New XAttribute("isshortcut", 0), New XAttribute("published", 0), New XAttribute("documentTypeId", If(CStr(document.Attribute("DocumentTypeId")), "0")),
+                                   New XAttribute("FileID", If(CStr(document.Attribute("fileId")), "0")), New XAttribute("fileSize", 0),
+                                   New XAttribute("isOffline", 0), New XAttribute("offlineState", 0), New XAttribute("majorVersion", 0), New XAttribute("minorVersion", 0)))
+        Return id
     End Function
 
     ''' <summary>The versions of the document, the oldest first.</summary>
@@ -242,6 +266,37 @@ Partial Public Class JobHandler
         Stamp(record, caller, False)
         If P_(p, "keepDocumentCheckedOut") <> "1" AndAlso P_(p, "keepDocumentCheckedOut").ToLowerInvariant() <> "true" Then SetCheckOut(id, "0") Else _Data.Save()
         Return versionId.ToString() & "|"
+    End Function
+
+    ''' <summary>
+    ''' The document to the recycle bin: its record marked deleted (when, by whom, from where) and
+    ''' its node taken out of the tree into a RecycleBinItem record, from which a restore puts it back.
+    ''' </summary>
+    Private Function DeleteDocument(ByVal id As String, ByVal caller As CallContext) As Boolean
+        Dim record As XElement = DocumentRecord(id)
+        Dim node As XElement = DocumentNode(id)
+        If node Is Nothing Then Return False
+        record.SetAttributeValue("deleted", 1)
+        record.SetAttributeValue("deletedDate", DateTime.UtcNow.ToString("u"))
+        record.SetAttributeValue("deletedById", CallerUserId(caller))
+        record.SetAttributeValue("deletedRefNodeId", CStr(node.Attribute("parent")))
+        record.SetAttributeValue("deletedRefNodeType", CStr(node.Attribute("parentNodeType")))
+        node.Remove()
+        _Data.AddRecord(New XElement("RecycleBinItem", node))
+        Return True
+    End Function
+
+    ''' <summary>The deleted document back in the tree where it was deleted from; False when it is not in the recycle bin.</summary>
+    Private Function RestoreDocument(ByVal id As String) As Boolean
+        Dim item As XElement = _Data.Records("RecycleBinItem").FirstOrDefault(Function(r) CStr(r.Elements().First().Attribute("id")) = id)
+        If item Is Nothing Then Return False
+        Dim node As XElement = item.Elements().First()
+        item.Remove()
+        Dim record As XElement = DocumentRecord(id)
+        record.SetAttributeValue("deleted", 0)
+        record.SetAttributeValue("deletedDate", "0001-01-01 00:00:00Z")
+        _Data.AddNode(New XElement(node))
+        Return True
     End Function
 
 #End Region

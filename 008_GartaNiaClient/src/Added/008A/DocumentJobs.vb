@@ -17,6 +17,8 @@ Namespace ActionModel
             Select Case Job
                 Case Fundamentals.Enums.Job.CreateDocumentConfirm
                     result = CreateFromLocalFiles()
+                Case Fundamentals.Enums.Job.DocumentCreateScratch
+                    result = CreateRegistration()
                 Case Fundamentals.Enums.Job.OU_Document_ShowActiveVersion, Fundamentals.Enums.Job.OU_Document_ShowSpecDocumentVersion
                     result = OpenActiveVersion()
                 Case Fundamentals.Enums.Job.OU_Document_CheckOut
@@ -71,17 +73,9 @@ Namespace ActionModel
                 If dialog.ShowDialog(OwnerForm) <> DialogResult.OK Then Return DialogResult.Cancel
                 fileNames = dialog.FileNames
             End Using
-            Dim fileId As Integer = Id
-            If Type = Fundamentals.Enums.NodeType.FileFolder Then fileId = Fundamentals.Model.FileFolder.LoadById(Provider, Id).FileId
             Dim result As DialogResult = DialogResult.Cancel
             For Each fileName As String In fileNames
-                Dim document As Fundamentals.Model.Document = Fundamentals.Model.Document.Create(Provider)
-                document.ParentId = Id
-                document.ParentType = Type
-                document.FileId = fileId
-                document.Title = IO.Path.GetFileNameWithoutExtension(fileName)
-                document.Extension = IO.Path.GetExtension(fileName)
-                document.DocumentTypeId = CommonFunctions.DocumentType_GetDefaultDocumentTypeId()
+                Dim document As Fundamentals.Model.Document = NewDocument(IO.Path.GetFileNameWithoutExtension(fileName), IO.Path.GetExtension(fileName))
                 If CommonDocumentAction.Document_Edit(document, OwnerForm, 0, True, False, Nothing, False, False) <> DialogResult.OK Then Continue For
                 Dim feedBack As String = String.Empty
                 Dim created As Fundamentals.Model.Document = Fundamentals.Model.Document.CreateDocumentFromUploadedFile(document, fileName, Provider, Fundamentals.Enums.CreateDocumentPrerequisites.CreateSingleDocument,
@@ -93,6 +87,32 @@ Namespace ActionModel
             Next
             If result = DialogResult.OK Then ShowResult(Id, Type)
             Return result
+        End Function
+
+        ''' <summary>A new document of the default document type in the file or folder Id/Type.</summary>
+        Private Function NewDocument(title As String, extension As String) As Fundamentals.Model.Document
+            Dim document As Fundamentals.Model.Document = Fundamentals.Model.Document.Create(Provider)
+            document.ParentId = Id
+            document.ParentType = Type
+            document.FileId = If(Type = Fundamentals.Enums.NodeType.FileFolder, Fundamentals.Model.FileFolder.LoadById(Provider, Id).FileId, Id)
+            document.Title = title
+            document.Extension = extension
+            document.DocumentTypeId = CommonFunctions.DocumentType_GetDefaultDocumentTypeId()
+            Return document
+        End Function
+
+        ''' <summary>
+        ''' Job.DocumentCreateScratch (the document registration button) in the file or folder
+        ''' Id/Type: a document of the default document type, without content, with the properties
+        ''' the user gives it in the new document's form.
+        ''' </summary>
+        Private Function CreateRegistration() As DialogResult
+            Dim document As Fundamentals.Model.Document = NewDocument(String.Empty, String.Empty)
+            If CommonDocumentAction.Document_Edit(document, OwnerForm, 0, True, False, Nothing, False, False) <> DialogResult.OK Then Return DialogResult.Cancel
+            If document.Save(False, False, False) = -1 Then Return DialogResult.Cancel
+            ActionId = document.Id
+            ShowResult(Id, Type)
+            Return DialogResult.OK
         End Function
 
         ''' <summary>
