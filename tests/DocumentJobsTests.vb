@@ -18,6 +18,8 @@ Public Class DocumentJobsTests
 
         Public Sub New()
             Dim port = ServerStandIn.FreePort()
+            ' demo's local work folder (its home directory, where documents are fetched to), one of this run's own.
+            File.WriteAllText(Data, File.ReadAllText(Data).Replace("account=""demo"" domain="""" homeDirectory=""""", $"account=""demo"" domain="""" homeDirectory=""{Path.Combine(Path.GetTempPath(), "DocumentJobs" & port)}"""))
             Dim server = ServerStandIn.Start(port, Data, ServerStandIn.LogTo("DocumentJobsTests.server.log"))
             Try
                 Output = ExplorerTry.RunInOwnProcess(port, "DocumentJobs")
