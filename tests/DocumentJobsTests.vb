@@ -1,4 +1,4 @@
-Imports System.IO
+﻿Imports System.IO
 Imports System.Reflection
 Imports System.Windows.Forms
 
@@ -18,6 +18,8 @@ Public Class DocumentJobsTests
 
         Public Sub New()
             Dim port = ServerStandIn.FreePort()
+            ' demo's local work folder (its home directory, where documents are fetched to), one of this run's own.
+            File.WriteAllText(Data, File.ReadAllText(Data).Replace("account=""demo"" domain="""" homeDirectory=""""", $"account=""demo"" domain="""" homeDirectory=""{Path.Combine(Path.GetTempPath(), "DocumentJobs" & port)}"""))
             Dim server = ServerStandIn.Start(port, Data, ServerStandIn.LogTo("DocumentJobsTests.server.log"))
             Try
                 Output = ExplorerTry.RunInOwnProcess(port, "DocumentJobs")
@@ -67,6 +69,54 @@ Public Class DocumentJobsTests
         Assert.Equal("102", CStr(folder.Attribute("FileID")))
         Assert.Contains("again: children of 2026-0003 Merger: Correspondence", _Run.Again)
     End Sub
+
+    <Fact>
+    Public Sub Properties_OpenOnTheMetadataOfADocumentOfTheTree()
+        Assert.Contains("properties window: @General_Document - GartaNia 2026: The lease of the office premises / @General_Description / Lease agreement", _Run.Output)
+    End Sub
+
+    <Fact>
+    Public Sub ImportDocument_SavesTheLocalFileAsADocumentOfTheFileAndItsMetadataEdited()
+        Assert.Contains("document imported: documents of 2026-0003 Merger: Correspondence, Merger plan", _Run.Output)
+        Dim document = _Run.Records("Document").Single(Function(d) CStr(d.Attribute("title")) = "Merger plan")
+        Assert.Equal(Tuple.Create("102", "Steps and dates of the merger"), Tuple.Create(CStr(document.Attribute("fileId")), CStr(document.Attribute("description"))))
+        Assert.Contains("again: documents of 2026-0003 Merger: Correspondence, Merger plan", _Run.Again)
+    End Sub
+
+    <Fact>
+    Public Sub CreateRegistration_SavesANewDocumentInTheFolder()
+        Assert.Contains("document registered: documents of Correspondence: Board minutes", _Run.Output)
+        Dim document = _Run.Records("Document").Single(Function(d) CStr(d.Attribute("title")) = "Board minutes")
+        Assert.Equal(Tuple.Create("1", "4", "102"), Tuple.Create(CStr(document.Attribute("parentId")), CStr(document.Attribute("parentType")), CStr(document.Attribute("fileId"))))
+        Assert.Contains("again: documents of Correspondence: Board minutes", _Run.Again)
+    End Sub
+
+    <Fact>
+    Public Sub OpenCheckOutCheckIn_FetchTheContentAndSaveTheNewVersionThatIsFetchedBackEqual()
+        Assert.Contains("opened: Merger plan.txt = Plan of the merger, first version", _Run.Output)
+        Assert.Contains("checked out: Merger plan.txt = Plan of the merger, first version", _Run.Output)
+        Assert.Contains("opened: Merger plan.txt = Plan of the merger, second version", _Run.Output)
+        Assert.Matches("versions: 1\.1 \* [^|]+ demo Dates agreed \| 1\.0 ", _Run.Output)
+        Dim document = _Run.Records("Document").Single(Function(d) CStr(d.Attribute("title")) = "Merger plan")
+        Assert.Equal(2, _Run.Records("DocumentVersion").Count(Function(v) CStr(v.Attribute("documentId")) = CStr(document.Attribute("id"))))
+        ' The undone check-out (UndoCheckOut) leaves the document free and its versions as they were.
+        Assert.Null(document.Attribute("checkOutToId"))
+    End Sub
+
+    <Fact>
+    Public Sub CheckIn_OfADocumentTheOtherUserHasCheckedOutIsRefusedAndNothingIsSaved()
+        Assert.Contains("check-in refused: @Document_CheckedOutWantToSeeReadOnlyVersion", _Run.Output)
+        Assert.Equal("2", CStr(_Run.Records("Document").Single(Function(d) CStr(d.Attribute("id")) = "1003").Attribute("checkOutToId")))
+        Assert.Equal(1, _Run.Records("DocumentVersion").Count(Function(v) CStr(v.Attribute("documentId")) = "1003"))
+    End Sub
+
+    <Fact>
+    Public Sub DeleteDocument_MovesItToTheRecycleBin()
+        Assert.Contains("deleted: documents of 2026-0001 Office lease: Lease agreement, Draft lease amendment", _Run.Output)
+        Dim document = _Run.Records("Document").Single(Function(d) CStr(d.Attribute("id")) = "1001")
+        Assert.Equal(Tuple.Create("1", "100"), Tuple.Create(CStr(document.Attribute("deleted")), CStr(document.Attribute("deletedRefNodeId"))))
+        Assert.Contains("again: documents of 2026-0001 Office lease: Lease agreement, Draft lease amendment", _Run.Again)
+    End Sub
 End Class
 
 ''' <summary>The jobs, one after another in the main window; a line for each finding.</summary>
@@ -78,7 +128,18 @@ Public Module DocumentJobsTry
         Dim jobs As New List(Of KeyValuePair(Of String, Action(Of Form))) From {
             New KeyValuePair(Of String, Action(Of Form))("EmptyFileName", AddressOf EmptyFileName),
             New KeyValuePair(Of String, Action(Of Form))("CreateFile", AddressOf CreateFile),
-            New KeyValuePair(Of String, Action(Of Form))("CreateFolder", AddressOf CreateFolder)}
+            New KeyValuePair(Of String, Action(Of Form))("CreateFolder", AddressOf CreateFolder),
+            New KeyValuePair(Of String, Action(Of Form))("ShowProperties", AddressOf ShowProperties),
+            New KeyValuePair(Of String, Action(Of Form))("ImportDocument", AddressOf ImportDocument),
+            New KeyValuePair(Of String, Action(Of Form))("EditProperties", AddressOf EditProperties),
+            New KeyValuePair(Of String, Action(Of Form))("CreateRegistration", AddressOf CreateRegistration),
+            New KeyValuePair(Of String, Action(Of Form))("OpenDocument", AddressOf OpenDocument),
+            New KeyValuePair(Of String, Action(Of Form))("CheckOutDocument", AddressOf CheckOutDocument),
+            New KeyValuePair(Of String, Action(Of Form))("CheckInDocument", AddressOf CheckInDocument),
+            New KeyValuePair(Of String, Action(Of Form))("VersionHistory", AddressOf VersionHistory),
+            New KeyValuePair(Of String, Action(Of Form))("UndoCheckOut", AddressOf UndoCheckOut),
+            New KeyValuePair(Of String, Action(Of Form))("CheckInOfAnotherUsersDocument", AddressOf CheckInOfAnotherUsersDocument),
+            New KeyValuePair(Of String, Action(Of Form))("DeleteDocument", AddressOf DeleteDocument)}
         For Each job In jobs
             Try
                 job.Value.Invoke(explorer)
@@ -136,6 +197,155 @@ Public Module DocumentJobsTry
         Console.WriteLine("folder created: " & Children(explorer, SelectNode(explorer, "Example Ltd", "Legal", "2026-0003 Merger")))
     End Sub
 
+    ''' <summary>The properties window of a document of the tree, opened from the ribbon on its metadata.</summary>
+    Private Sub ShowProperties(explorer As Form)
+        SelectDocument(explorer, "Lease agreement", "Example Ltd", "Legal", "Contracts", "2026-0001 Office lease")
+        Click(explorer, "PropertiesButtonItem")
+        Dim host = WaitFor("DocumentBaseHost")
+        Console.WriteLine("properties window: " & OnUi(host, Function() host.Text & ": " & ExplorerTry.Texts(host)))
+        OnUi(host, Sub() host.Close())
+        WaitClosed(host)
+    End Sub
+
+    ''' <summary>A local file of this run's work folder with the text.</summary>
+    Public Function LocalFile(name As String, text As String) As String
+        Dim folder = Path.Combine(Path.GetTempPath(), "DocumentJobsTry")
+        Directory.CreateDirectory(folder)
+        Dim file = Path.Combine(folder, name)
+        IO.File.WriteAllText(file, text)
+        Return file
+    End Function
+
+    Private Sub ImportDocument(explorer As Form)
+        SelectNode(explorer, "Example Ltd", "Legal", "2026-0003 Merger")
+        Click(explorer, "UploadDocumentButton")
+        PickFile(LocalFile("Merger plan.txt", "Plan of the merger, first version"))
+        Dim host = WaitFor("DocumentBaseHost")
+        OnUi(host, Sub() SaveButton(host.Controls.OfType(Of Control)().First(Function(c) c.GetType().Name = "DocumentFormDesign")).PerformClick())
+        WaitClosed(host)
+        Console.WriteLine("document imported: " & WaitForText(Function() GridItems(explorer), "Merger plan"))
+    End Sub
+
+    ''' <summary>A document registration (a document of the default type, without content) made in a folder from the ribbon.</summary>
+    Private Sub CreateRegistration(explorer As Form)
+        SelectNode(explorer, "Example Ltd", "Legal", "2026-0003 Merger", "Correspondence")
+        Click(explorer, "DocumentRegistrationButtonItem")
+        Dim host = WaitFor("DocumentBaseHost")
+        OnUi(host, Sub()
+                       Dim design = host.Controls.OfType(Of Control)().First(Function(c) c.GetType().Name = "DocumentFormDesign")
+                       CType(Member(design, "_TitleBox"), TextBox).Text = "Board minutes"
+                       SaveButton(design).PerformClick()
+                   End Sub)
+        WaitClosed(host)
+        Console.WriteLine("document registered: " & WaitForText(Function() GridItems(explorer), "Board minutes"))
+    End Sub
+
+    ''' <summary>Selects the row named name in the explorer grid of the tree node at path (the grid gets the focus).</summary>
+    Public Sub SelectDocument(explorer As Form, name As String, ParamArray path As String())
+        SelectNode(explorer, path)
+        WaitForText(Function() GridItems(explorer), name)
+        Dim grid As Object = Member(explorer, "OUTreeExplorer")
+        OnUi(explorer, Sub()
+                           Dim row = Enumerable.Range(0, CInt(grid.RowsCount)).First(Function(i) CStr(grid.GetOuItemByRowIndex(i).ItemName) = name)
+                           CType(grid.OUTreeExplorerDataGridView, Control).Focus()
+                           grid.SetSelectedRowIndex(row)
+                       End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' The file the client fetched to the local work folder and had the system open, with its text:
+    ''' the system here (Mono) has no program to open a document with, so the client's own message
+    ''' names the file; it is closed. "(nothing)" while no such message shows.
+    ''' </summary>
+    Public Function OpenedFiles() As String
+        Dim box = Application.OpenForms.Cast(Of Form)().ToList().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
+        If box Is Nothing Then Return "(nothing)"
+        Dim opened = FormText(box).Split(ControlChars.Lf).Last().Trim()
+        If Not File.Exists(opened) Then Return "(nothing)"
+        OnUi(box, Sub() box.Close())
+        _LastOpened = opened
+        Return Path.GetFileName(opened) & " = " & File.ReadAllText(opened)
+    End Function
+
+    Private _LastOpened As String
+
+    Private Sub EditProperties(explorer As Form)
+        SelectDocument(explorer, "Merger plan", "Example Ltd", "Legal", "2026-0003 Merger")
+        Click(explorer, "PropertiesButtonItem")
+        Dim host = WaitFor("DocumentBaseHost")
+        OnUi(host, Sub()
+                       Dim design = host.Controls.OfType(Of Control)().First(Function(c) c.GetType().Name = "DocumentFormDesign")
+                       CType(Member(design, "_DescriptionBox"), TextBox).Text = "Steps and dates of the merger"
+                       SaveButton(design).PerformClick()
+                   End Sub)
+        WaitClosed(host)
+        Console.WriteLine("properties saved")
+    End Sub
+
+    Private Sub OpenDocument(explorer As Form)
+        SelectDocument(explorer, "Merger plan", "Example Ltd", "Legal", "2026-0003 Merger")
+        Click(explorer, "ShowVersionButtonItem")
+        Console.WriteLine("opened: " & WaitForText(AddressOf OpenedFiles, "Merger plan"))
+    End Sub
+
+    Private Sub CheckOutDocument(explorer As Form)
+        SelectDocument(explorer, "Merger plan", "Example Ltd", "Legal", "2026-0003 Merger")
+        Click(explorer, "CheckOutButtonItem")
+        Console.WriteLine("checked out: " & WaitForText(AddressOf OpenedFiles, "Merger plan"))
+    End Sub
+
+    ''' <summary>The check-out file edited, then checked in as a new version through the check-in dialog, then opened again.</summary>
+    Private Sub CheckInDocument(explorer As Form)
+        File.WriteAllText(_LastOpened, "Plan of the merger, second version")
+        SelectDocument(explorer, "Merger plan", "Example Ltd", "Legal", "2026-0003 Merger")
+        Click(explorer, "CheckInButtonItem")
+        Dim dialog = WaitFor("CheckInUndoCheckOut")
+        OnUi(dialog, Sub()
+                         CType(Member(dialog, "_CommentBox"), TextBox).Text = "Dates agreed"
+                         CType(Member(dialog, "_OkButton"), Button).PerformClick()
+                     End Sub)
+        WaitClosed(dialog)
+        OpenDocument(explorer)
+    End Sub
+
+    Private Sub VersionHistory(explorer As Form)
+        SelectDocument(explorer, "Merger plan", "Example Ltd", "Legal", "2026-0003 Merger")
+        Click(explorer, "VersionsFormButtonItem")
+        Dim form = WaitFor("DocumentVersionsForm")
+        Console.WriteLine("versions: " & OnUi(form, Function() String.Join(" | ", CType(Member(form, "_List"), ListView).Items.Cast(Of ListViewItem)().Select(Function(i) String.Join(" ", i.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(s) s.Text))))))
+        OnUi(form, Sub() form.Close())
+    End Sub
+
+    Private Sub UndoCheckOut(explorer As Form)
+        SelectDocument(explorer, "Merger plan", "Example Ltd", "Legal", "2026-0003 Merger")
+        Click(explorer, "CheckOutButtonItem")
+        WaitForText(AddressOf OpenedFiles, "Merger plan")
+        explorer.BeginInvoke(New MethodInvoker(Sub() explorer.GetType().GetMethod("Document_UndoCheckOut", Flags).Invoke(explorer, {Member(explorer, "OUItem"), Tree(explorer), Member(explorer, "OUTreeExplorer")})))
+        Dim dialog = WaitFor("CheckInUndoCheckOut")
+        OnUi(dialog, Sub() CType(Member(dialog, "_OkButton"), Button).PerformClick())
+        WaitClosed(dialog)
+        OpenDocument(explorer)
+    End Sub
+
+    ''' <summary>A document deleted from the ribbon (the user confirms) goes to the recycle bin: the file no longer lists it.</summary>
+    Private Sub DeleteDocument(explorer As Form)
+        SelectDocument(explorer, "Floor plan", "Example Ltd", "Legal", "Contracts", "2026-0001 Office lease")
+        Click(explorer, "DeleteButtonItem")
+        Dim box = WaitFor("MessageBoxForm")
+        OnUi(box, Sub() box.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "Yes").PerformClick())
+        Console.WriteLine("deleted: " & WaitForText(Function() GridItems(explorer), "Lease agreement, Draft lease amendment"))
+    End Sub
+
+    ''' <summary>A check-in of a document the other user has checked out: the client's message, nothing saved.</summary>
+    Private Sub CheckInOfAnotherUsersDocument(explorer As Form)
+        SelectDocument(explorer, "Draft lease amendment", "Example Ltd", "Legal", "Contracts", "2026-0001 Office lease")
+        Click(explorer, "CheckInButtonItem")
+        Dim box = WaitFor("MessageBoxForm")
+        Console.WriteLine("check-in refused: " & FormText(box))
+        OnUi(box, Sub() CType(box.AcceptButton, Button).PerformClick())
+        WaitClosed(box)
+    End Sub
+
 #End Region
 
 #Region " Helpers "
@@ -175,6 +385,16 @@ Public Module DocumentJobsTry
         Return OnUi(explorer, Function() $"documents of {Tree(explorer).SelectedNode.Text}: " & String.Join(", ", Enumerable.Range(0, CInt(grid.RowsCount)).Select(Function(i) CStr(grid.GetOuItemByRowIndex(i).ItemName))))
     End Function
 
+    ''' <summary>Picks path in the open-file dialog the job shows (Mono's dialog form) and opens it.</summary>
+    Public Sub PickFile(path As String)
+        Dim form = WaitFor("DialogForm")
+        OnUi(form, Sub()
+                       Dim dialog = form.GetType().GetField("owner", Flags).GetValue(form)
+                       CType(Member(dialog, "fileNameComboBox"), ComboBox).Text = path
+                       CType(Member(dialog, "openSaveButton"), Button).PerformClick()
+                   End Sub)
+    End Sub
+
     Public Function SaveButton(container As Control) As Button
         Return container.Controls.OfType(Of Button)().First(Function(b) b.Dock = DockStyle.Bottom)
     End Function
@@ -190,17 +410,34 @@ Public Module DocumentJobsTry
         Throw New TimeoutException($"No {typeName}; open: {OpenForms()}")
     End Function
 
+    ''' <summary>The text read once it holds expected (or after seconds, as it is then).</summary>
+    Public Function WaitForText(read As Func(Of String), expected As String, Optional seconds As Integer = 30) As String
+        Dim stopAt = DateTime.Now.AddSeconds(seconds)
+        Dim text = read()
+        While Not text.Contains(expected) AndAlso DateTime.Now < stopAt
+            Threading.Thread.Sleep(300)
+            text = read()
+        End While
+        Return text
+    End Function
+
     Public Sub WaitClosed(form As Form, Optional seconds As Integer = 30)
         Dim stopAt = DateTime.Now.AddSeconds(seconds)
         While DateTime.Now < stopAt
-            If form.IsDisposed OrElse Not OnUi(form, Function() form.Visible) Then Return
+            If form.IsDisposed OrElse Not form.IsHandleCreated OrElse Not OnUi(form, Function() form.Visible) Then Return
             Threading.Thread.Sleep(200)
         End While
         Throw New TimeoutException($"{form.GetType().Name} stays open; open: {OpenForms()}")
     End Sub
 
     Public Function OpenForms() As String
-        Return String.Join(" | ", Application.OpenForms.Cast(Of Form)().ToList().Where(Function(f) f.Visible AndAlso f.GetType().Name <> "GartaNiaExplorer").Select(Function(f) f.GetType().Name & " " & f.Text & ": " & ExplorerTry.Texts(f)))
+        Return String.Join(" | ", Application.OpenForms.Cast(Of Form)().ToList().Where(Function(f) f.Visible AndAlso f.GetType().Name <> "GartaNiaExplorer").Select(Function(f) f.GetType().Name & " " & f.Text & ": " & FormText(f)))
+    End Function
+
+    ''' <summary>What a window says: its controls' texts, and a message box's message.</summary>
+    Public Function FormText(form As Form) As String
+        If form.GetType().Name = "MessageBoxForm" Then Return CStr(Member(form, "msgbox_text"))
+        Return ExplorerTry.Texts(form)
     End Function
 
     ''' <summary>Closes the windows a failed job left open over the main window.</summary>
@@ -222,5 +459,10 @@ Public Module DocumentJobsAgainTry
     Public Sub Run(explorer As Form)
         Console.WriteLine("again: " & DocumentJobsTry.Children(explorer, DocumentJobsTry.SelectNode(explorer, "Example Ltd", "Legal")))
         Console.WriteLine("again: " & DocumentJobsTry.Children(explorer, DocumentJobsTry.SelectNode(explorer, "Example Ltd", "Legal", "2026-0003 Merger")))
+        Console.WriteLine("again: " & DocumentJobsTry.WaitForText(Function() DocumentJobsTry.GridItems(explorer), "Merger plan"))
+        DocumentJobsTry.SelectNode(explorer, "Example Ltd", "Legal", "2026-0003 Merger", "Correspondence")
+        Console.WriteLine("again: " & DocumentJobsTry.WaitForText(Function() DocumentJobsTry.GridItems(explorer), "Board minutes"))
+        DocumentJobsTry.SelectNode(explorer, "Example Ltd", "Legal", "Contracts", "2026-0001 Office lease")
+        Console.WriteLine("again: " & DocumentJobsTry.WaitForText(Function() DocumentJobsTry.GridItems(explorer), "Lease agreement"))
     End Sub
 End Module

@@ -207,7 +207,8 @@ Partial Public Class JobHandler
                  "ExplorerView_LoadById", "Contact_Search", "LoadFilesByNumber"
                 Return RunSearchJob(name, p, caller)
             ' ---- the client's document jobs: files, folders, documents and their versions (JobHandler.Documents.vb) ----
-            Case "Save", "FileFolder_Save"
+            Case "Save", "FileFolder_Save", "CreateDocumentFromUploadFileServer", "ServerCacheDocumentSave", "ShowActive", "DocumentVersion_LoadActive", "DocumentVersion_LoadAll",
+                 "DoCheckOut", "ServerDoCheckIn", "UndoCheckOut", "FileFolder_InUse", "LoadByIdNumberSeries", "DeleteDocument", "WebServiceRestoreDocument", "FileFolder_LoadById"
                 Return RunDocumentJob(name, p, caller)
             ' ---- the address book: contact types, contacts, groups, letter mailing lists (JobHandler.AddressBook.vb) ----
             Case "ExplorerView_LoadByType", "ExplorerViewUserRelation_GetRelationForUserAndNode", "ExplorerViewUserRelation_Save", "LoadAllContactType", "LoadAllInUseContactType", "Contact_LoadByContactTypeId", "Contact_LoadById", "Contact_LoadPersonsByCompanyId",
@@ -251,7 +252,7 @@ Partial Public Class JobHandler
                  "GetAllWorkflowSystemEvents", "SaveWorkflowSystemEvent", "DeleteWorkflowSystemEvent", "MetaForm_FormLoadByType", "LoadAllWorkflowInstanceNodes", "GetWorkflowInstanceById", "SaveWorkflowInstance", "GetWorkflowSendEventList", "GetSendEventsByInstanceId", "AddEventToWorkflowSendEventQueue"
                 Return RunStudioJob(name, p, caller)
             ' ---- the Office add-in's ribbon: usage logged, check-in and check-out, number series, states, merge fields (JobHandler.Addin.vb) ----
-            Case "LogUsage", "ServerDoCheckIn", "UndoCheckOut", "LoadByIdNumberSeries", "MetaForm_LoadFieldsForDocumentDistribution",
+            Case "LogUsage", "MetaForm_LoadFieldsForDocumentDistribution",
                  "GetIsDocumentDeleted", "LoadAllDocumentStatus", "SaveCheckOutInfo"
                 Return RunAddinJob(name, p, caller)
 
@@ -338,7 +339,11 @@ Partial Public Class JobHandler
     Private Shared Function ReadParameters(ByVal request As String) As Dictionary(Of String, String)
         Dim result As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
         If String.IsNullOrWhiteSpace(request) Then Return result
-        Dim root As XElement = XElement.Parse(request)
+        ' Values may hold the control characters the client's log entries are joined with.
+        Dim root As XElement
+        Using reader As Xml.XmlReader = Xml.XmlReader.Create(New StringReader(request), New Xml.XmlReaderSettings() With {.CheckCharacters = False})
+            root = XElement.Load(reader)
+        End Using
         For Each param As XElement In root.DescendantsAndSelf("param")
             result(CStr(param.Attribute("name"))) = If(CStr(param.Attribute("value")), String.Empty)
         Next
