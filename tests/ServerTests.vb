@@ -31,7 +31,7 @@ Public Class ServerTests
         Dim roots = Nodes.NodeBase.LoadTreeLevel(anonymous, 0, NodeType.Non_Specified, NodeType.Non_Specified)
         Assert.Equal("Example Ltd", Assert.Single(roots).Name)
         Dim documents = Nodes.NodeBase.LoadTreeLevel(anonymous, 100, NodeType.File, NodeType.File, showDocuments:=True)
-        Assert.Equal(2, documents.Count)
+        Assert.Equal(3, documents.Count)
         Assert.Equal(2, DocumentVersion.LoadLatest(anonymous, 1000).MajorVersion)
     End Sub
 
