@@ -230,7 +230,7 @@ Public Class ImportTests
         Dim wrong = Providers.WebService.Provider.Create(Session.WebServiceSession.Create(), user, "demo", "wrong")
         Assert.Throws(Of Providers.WebService.Provider.ExceptionOnServer)(Function() Nodes.NodeBase.LoadTreeLevel(wrong, 100, NodeType.File, NodeType.File, showDocuments:=True))
         Dim right = Providers.WebService.Provider.Create(Session.WebServiceSession.Create(), user, "demo", "demo")
-        Assert.Equal(2, Nodes.NodeBase.LoadTreeLevel(right, 100, NodeType.File, NodeType.File, showDocuments:=True).Count)
+        Assert.Equal(3, Nodes.NodeBase.LoadTreeLevel(right, 100, NodeType.File, NodeType.File, showDocuments:=True).Count)
     End Sub
 
     ''' <summary>
