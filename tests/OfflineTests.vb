@@ -21,7 +21,8 @@ End Class
 ''' <summary>
 ''' The offline mode: the lists the offline provider works from are written to the local offline folder
 ''' and the offline provider is made anew on it; it looks for the Windows user among the users kept there
-''' (the stand-in's users have no domain, so the client tells the user that he is not registered).
+''' (the stand-in's users have no domain, so the client tells the user that he is not registered); the
+''' users kept there are read back through the offline provider.
 ''' </summary>
 Public Module OfflineTry
     Public Sub Run(explorer As Windows.Forms.Form)
@@ -33,7 +34,9 @@ Public Module OfflineTry
         explorer.BeginInvoke(New Windows.Forms.MethodInvoker(Sub() explorer.GetType().GetMethod("ShowOfflineMode", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(explorer, Nothing)))
         PrintMessage()
         Console.WriteLine("offline files: " & String.Join(", ", names.Where(Function(n) IO.File.Exists(IO.Path.Combine(folder, n)))))
-        Dim users = XDocument.Load(IO.Path.Combine(folder, "users.xml")).Descendants("User")
-        Console.WriteLine("offline users: " & String.Join(", ", users.Select(Function(u) CStr(u.Attribute("account")))))
+        ' Read back through the offline provider (User.FromXml reads each user's addresses, e-mail
+        ' addresses and phones through its parts).
+        Dim users = Global.GartaNia.Client.Common.MyApplication.OfflineProvider.User.LoadAll()
+        Console.WriteLine("offline users: " & String.Join(", ", users.Select(Function(u) u.Account)))
     End Sub
 End Module

@@ -256,6 +256,9 @@ Partial Public Class JobHandler
                  "GetIsDocumentDeleted", "LoadAllDocumentStatus", "SaveCheckOutInfo"
                 Return RunAddinJob(name, p, caller)
 
+            ' ---- offline work: a file's documents, those marked offline (JobHandler.Offline.vb) ----
+            Case "LoadAllOnlineDocumentsInFile", "LoadAllMarkedOfflineInFile"
+                Return RunOfflineJob(name, p, caller)
             ' ---- what the user may do on a record (JobHandler.Permission.vb) ----
             Case "LoadPermission", "HasPermission"
                 Return RunPermissionJob(name, p, caller)

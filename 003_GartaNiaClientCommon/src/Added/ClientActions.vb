@@ -17,6 +17,7 @@ Namespace Global.GartaNia.Client.ActionModel
         End Function
 
         Protected Overrides Function ExecuteJob() As System.Windows.Forms.DialogResult
+            If IsOfflineJob Then Return ExecuteOfflineJob()
             If Job <> Global.GartaNia.Fundamentals.Enums.Job.NewFile AndAlso Job <> Global.GartaNia.Fundamentals.Enums.Job.FileCreate Then Return System.Windows.Forms.DialogResult.Cancel
             Dim provider As Global.GartaNia.Fundamentals.Model.Provider = Global.GartaNia.Client.Common.MyApplication.Provider
             Using dialog As New Global.GartaNia.Client.UI.Forms.File.NewFileDialog(Id, Type)

@@ -9,13 +9,12 @@ Imports GartaNia.Application.Context
 Namespace Model.Providers.Offline
 #Region "Document"
     ''' <summary>
-    ''' Offline document service. Every member either hands the call to
-    ''' SharedOnlineProvider.Document or throws NotImplementedException. Nothing is stored or
-    ''' computed here, so all behaviour, validation and results come from the online provider.
-    ''' Callers that may run without a connection must expect NotImplementedException from any
-    ''' member.
+    ''' Offline document service. Every member hands the call to SharedOnlineProvider.Document;
+    ''' without one, the documents taken offline (documents.xml of the offline folder, Document.Kept.vb)
+    ''' are loaded, listed, saved and their content read there, and any other member throws
+    ''' NotImplementedException.
     ''' </summary>
-    Public Class Document
+    Partial Public Class Document
         Inherits Providers.Document
 
 #Region "vars"
@@ -154,7 +153,7 @@ Namespace Model.Providers.Offline
 
         ''' <summary>
         ''' document is ByRef. If the online Save assigns a new instance, that assignment flows back
-        ''' to the caller. Offline, the throw leaves the caller's document reference as it was.
+        ''' to the caller. Offline, the document taken offline is saved in the offline folder.
         ''' </summary>
         Public Overrides Function Save(ByRef document As GartaNia.Fundamentals.Model.Document, ByVal isPartSave As Boolean, ByVal isTaxonomySave As Boolean, ByVal isKeywordSave As Boolean, ByVal discardAnotherUserChanges As Boolean,
                                        Optional ByVal docsOpenSave As Boolean = False, Optional ByVal skipCheckOut As Boolean = False, Optional ByVal logAction As Boolean = True, Optional ByVal userId As Integer = Integer.MinValue, Optional runOnDocumentUpdatedWorkflow As Boolean = True,
@@ -166,7 +165,7 @@ Namespace Model.Providers.Offline
             If SharedOnlineProvider IsNot Nothing Then
                 Return SharedOnlineProvider.Document.Save(document, isPartSave, isTaxonomySave, isKeywordSave, discardAnotherUserChanges, docsOpenSave, skipCheckOut, logAction, userId, runOnDocumentUpdatedWorkflow, logActionDocumentWasCreatedFromTemplate, isDailyMailSave, copyPartsToParentFile, callerSource)
             Else
-                Throw New NotImplementedException("Offline provider shouldn't call Save method for this object type")
+                Return SaveKept(document)
             End If
         End Function
 
@@ -207,14 +206,14 @@ Namespace Model.Providers.Offline
         End Sub
 
         ''' <summary>
-        ''' Returns the byte array produced by the online provider. Offline there is no cached
-        ''' content, so this throws instead of returning Nothing or an empty array.
+        ''' Returns the byte array produced by the online provider; offline, the content kept with the
+        ''' document taken offline (its CheckOutPath).
         ''' </summary>
         Public Overrides Function GetDocumentContent(ByVal documentId As Integer) As Byte()
             If SharedOnlineProvider IsNot Nothing Then
                 Return SharedOnlineProvider.Document.GetDocumentContent(documentId)
             Else
-                Throw New NotImplementedException("Offline provider shouldn't call GetDocumentContent method for this object type")
+                Return IO.File.ReadAllBytes(KeptDocument(documentId).CheckOutPath)
             End If
         End Function
 
@@ -287,7 +286,7 @@ Namespace Model.Providers.Offline
             If SharedOnlineProvider IsNot Nothing Then
                 Return SharedOnlineProvider.Document.LoadById(documentId, isLoadParts, logViewProperties, logViewContent, loadAllProperties, loadMailList, loadKeyWords)
             Else
-                Throw New NotImplementedException("Offline provider shouldn't call LoadById method for this object type")
+                Return KeptDocument(documentId)
             End If
         End Function
 
@@ -681,14 +680,14 @@ Namespace Model.Providers.Offline
         End Function
 
         ''' <summary>
-        ''' Even the list of documents marked offline is read from the online provider; there is no
-        ''' local answer.
+        ''' The list of documents marked offline is read from the online provider; offline, from the
+        ''' documents taken offline.
         ''' </summary>
         Public Overrides Function LoadAllMarkedOfflineInFile(ByVal fileId As Integer) As GartaNiaObjectList(Of Fundamentals.Model.Document)
             If SharedOnlineProvider IsNot Nothing Then
                 Return SharedOnlineProvider.Document.LoadAllMarkedOfflineInFile(fileId)
             Else
-                Throw New NotImplementedException("Offline provider shouldn't call LoadAllMarkedOfflineInFile method for this object type")
+                Return New GartaNiaObjectList(Of Fundamentals.Model.Document)(KeptDocuments().Where(Function(d) d.FileId = fileId))
             End If
         End Function
 

@@ -481,9 +481,13 @@ Public NotInheritable Class Provider
 			Throw New NotImplementedException
 		End Get
 	End Property
+	Private _Address As Address
 	Public Overrides ReadOnly Property Address As Providers.Users.Address
 		Get
-			Throw New NotImplementedException
+			If _Address Is Nothing Then
+				_Address = New Address(Me)
+			End If
+			Return _Address
 		End Get
 	End Property
 
@@ -584,9 +588,13 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
+	Private _EmailAddress As EmailAddress
 	Public Overrides ReadOnly Property EmailAddress As Providers.Users.EmailAddress
 		Get
-			Throw New NotImplementedException
+			If _EmailAddress Is Nothing Then
+				_EmailAddress = New EmailAddress(Me)
+			End If
+			Return _EmailAddress
 		End Get
 	End Property
 
@@ -782,9 +790,13 @@ Public NotInheritable Class Provider
 		End Get
 	End Property
 
+	Private _Phone As Phone
 	Public Overrides ReadOnly Property Phone As Providers.Users.Phone
 		Get
-			Throw New NotImplementedException
+			If _Phone Is Nothing Then
+				_Phone = New Phone(Me)
+			End If
+			Return _Phone
 		End Get
 	End Property
 
