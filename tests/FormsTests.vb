@@ -18,10 +18,13 @@ Public Class FormsTests
         Assert.Contains("forms of Form data: Complaint" & vbLf, output)
         Assert.Matches("children of Legal: [^\n]*Applications", output)
         Dim data = XDocument.Load(dataFile)
+        ' Drafts, made and deleted again, is gone; Applications, in use, stays.
         Dim folder = data.Root.Element("records").Elements("FormFolder").Single()
         Assert.Equal({"Applications", "2", "1"}, {CStr(folder.Attribute("name")), CStr(folder.Attribute("parentId")), CStr(folder.Attribute("parentType"))})
         Assert.Contains("saved empty: False, @Validation_RequiredFieldsAreNotFilledOut" & vbLf, output)
         Assert.Contains("window open: False" & vbLf & "shown again: Details=Room 12, Subject=Broken window" & vbLf, output)
+        Assert.Contains("delete Applications: @General_InUse" & vbLf, output)
+        Assert.Contains("delete Drafts: (no message)" & vbLf, output)
         Dim formData = data.Root.Element("records").Elements("FormData").Single()
         Assert.Equal({"2", CStr(folder.Attribute("formFolderId")), "<customdata><subject>Broken window</subject><details>Room 12</details></customdata>"},
                      {CStr(formData.Attribute("formId")), CStr(formData.Attribute("parentId")), CStr(formData.Attribute("customData"))})
@@ -31,7 +34,8 @@ End Class
 ''' <summary>
 ''' The forms explorer, opened from the administration panel: its tree's form folders, and the forms
 ''' of a folder in its grid when the folder is selected. Then a new form folder under the unit Legal
-''' of the main window's tree (the new form folder button), named in the client's name box.
+''' of the main window's tree (the new form folder button), named in the client's name box. Last, form
+''' folders deleted from the tree.
 ''' </summary>
 Public Module FormsTry
     Public Sub Run(explorer As Windows.Forms.Form)
@@ -47,15 +51,7 @@ Public Module FormsTry
 
         Dim tree = CType(Member(explorer, "OUTree"), DevComponents.AdvTree.AdvTree)
         Dim legal = ExplorerTry.ShowChildren(explorer, OnUi(explorer, Function() tree.Nodes(0)), "Legal")
-        OnUi(explorer, Sub() tree.SelectedNode = legal)
-        Dim button = CType(Member(explorer, "NewFormFolderButtonItem"), DevComponents.DotNetBar.ButtonItem)
-        explorer.BeginInvoke(New Windows.Forms.MethodInvoker(Sub() button.RaiseClick()))
-        Dim box = ExplorerTry.WaitForForm("Form")
-        OnUi(box, Sub()
-                      AllControls(box).OfType(Of Windows.Forms.TextBox)().First().Text = "Applications"
-                      AllControls(box).OfType(Of Windows.Forms.Button)().First(Function(b) b.Text = "OK").PerformClick()
-                  End Sub)
-        Threading.Thread.Sleep(5000)
+        NewFormFolder(explorer, tree, legal, "Applications")
         Dim applications = ExplorerTry.ShowChildren(explorer, legal, "Applications")
 
         ' A form filled in there (the new workflow form button's form): saved first with its mandatory
@@ -82,5 +78,44 @@ Public Module FormsTry
         host = ExplorerTry.WaitForForm("DocumentBaseHost")
         Console.WriteLine("shown again: " & OnUi(host, Function() String.Join(", ", AllControls(host).OfType(Of Windows.Forms.TextBox)().Select(Function(b) b.Name & "=" & b.Text))))
         OnUi(host, Sub() host.Close())
+
+        ' The form folders deleted from the tree (its delete key): Applications holds the form data,
+        ' so the client refuses with its message; an empty new one, Drafts, is deleted.
+        Console.WriteLine("delete Applications: " & DeleteFormFolder(explorer, tree, applications))
+        NewFormFolder(explorer, tree, legal, "Drafts")
+        Console.WriteLine("delete Drafts: " & DeleteFormFolder(explorer, tree, ExplorerTry.ShowChildren(explorer, legal, "Drafts")))
+        ExplorerTry.ShowChildren(explorer, legal, "Applications")
     End Sub
+
+    ''' <summary>A new form folder under the node, named in the client's name box (the new form folder button).</summary>
+    Private Sub NewFormFolder(explorer As Windows.Forms.Form, tree As DevComponents.AdvTree.AdvTree, parent As DevComponents.AdvTree.Node, name As String)
+        OnUi(explorer, Sub() tree.SelectedNode = parent)
+        Dim button = CType(Member(explorer, "NewFormFolderButtonItem"), DevComponents.DotNetBar.ButtonItem)
+        explorer.BeginInvoke(New Windows.Forms.MethodInvoker(Sub() button.RaiseClick()))
+        Dim box = ExplorerTry.WaitForForm("Form")
+        OnUi(box, Sub()
+                      AllControls(box).OfType(Of Windows.Forms.TextBox)().First().Text = name
+                      AllControls(box).OfType(Of Windows.Forms.Button)().First(Function(b) b.Text = "OK").PerformClick()
+                  End Sub)
+        Threading.Thread.Sleep(5000)
+    End Sub
+
+    ''' <summary>Deletes the form folder node as the tree's delete key does, confirming; the client's messages after the confirmation.</summary>
+    Private Function DeleteFormFolder(explorer As Windows.Forms.Form, tree As DevComponents.AdvTree.AdvTree, node As DevComponents.AdvTree.Node) As String
+        OnUi(explorer, Sub()
+                           tree.SelectedNode = node
+                           tree.Focus()
+                       End Sub)
+        explorer.BeginInvoke(New Windows.Forms.MethodInvoker(Sub() explorer.GetType().GetMethod("DeleteButtonPerformAction").Invoke(explorer, Nothing)))
+        Dim confirm = ExplorerTry.WaitForForm("MessageBoxForm")
+        OnUi(confirm, Sub() confirm.Controls.OfType(Of Windows.Forms.Button)().First(Function(b) b.Text.Replace("&", "") = "Yes").PerformClick())
+        Threading.Thread.Sleep(3000)
+        Dim message = OnUi(explorer, Function() Windows.Forms.Application.OpenForms.OfType(Of Windows.Forms.Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm"))
+        If message Is Nothing Then Return "(no message)"
+        Return OnUi(message, Function()
+                                 Dim text = CStr(Member(message, "msgbox_text"))
+                                 message.Close()
+                                 Return text
+                             End Function)
+    End Function
 End Module

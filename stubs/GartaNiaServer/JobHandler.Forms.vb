@@ -3,7 +3,7 @@
 ' folders: the forms of a designer's form folder (a group of the designer's tree, whose nodes the
 ' data's nodes hold) and the fields of a type are read from the Form and Field records of the data
 ' file, in the element form the client's model (MetaForms.Form, Field) writes; a new form folder (WFForm.FormFolder) is kept as a record
-' and as a node under its parent in the tree. The forms a user fills in (the new workflow form button) are
+' and as a node under its parent in the tree, renamed and deleted there (in use while it holds form data or nodes). The forms a user fills in (the new workflow form button) are
 ' the Form records of their type, their fields the Field records of the form (formId); filled-in form data
 ' (WFForm.FormData, its values in customData) is kept as FormData records.
 Partial Public Class JobHandler
@@ -37,6 +37,17 @@ Partial Public Class JobHandler
                 Return StoreRecord(formData, "formDataId").ToString()
             Case "FormDataLoad"
                 Return ObjectAnswer(_Data.FindRecord("FormData", "formDataId", P_(p, "formDataId")))
+            Case "FormFolderLoad"
+                Return ObjectAnswer(_Data.FindRecord("FormFolder", "formFolderId", P_(p, "formFolderId")))
+            Case "FormFolder_InUse"
+                ' In use: form data is kept in it, or it holds other nodes.
+                Return (_Data.Records("FormData").Any(Function(r) CStr(r.Attribute("parentId")) = P_(p, "formFolderId")) OrElse
+                        _Data.Nodes.Any(Function(n) CStr(n.Attribute("parent")) = P_(p, "formFolderId") AndAlso CStr(n.Attribute("parentNodeType")) = NODETYPE_FORMFOLDER.ToString())).ToString()
+            Case "FormFolder_Delete"
+                _Data.FindRecord("FormFolder", "formFolderId", P_(p, "formFolderId")).Remove()
+                FindNode(P_(p, "formFolderId"), NODETYPE_FORMFOLDER.ToString()).Remove()
+                _Data.Save()
+                Return String.Empty
         End Select
         Return Nothing
     End Function
@@ -48,7 +59,10 @@ Partial Public Class JobHandler
         Dim name As String = If(CStr(folder.Attribute("name")), "").Trim()
         If name.Length = 0 Then Throw New ArgumentException("A form folder must have a name.", "formFolder")
         Dim id As Integer = CInt(If(CStr(folder.Attribute("formFolderId")), "0"))
-        If id > 0 Then Return StoreRecord(folder, "formFolderId")
+        If id > 0 Then
+            FindNode(id.ToString(), NODETYPE_FORMFOLDER.ToString()).SetAttributeValue("name", name)
+            Return StoreRecord(folder, "formFolderId")
+        End If
         Stamp(folder, caller, True)
         id = NextNodeId(NODETYPE_FORMFOLDER, "FormFolder")
         folder.SetAttributeValue("formFolderId", id)

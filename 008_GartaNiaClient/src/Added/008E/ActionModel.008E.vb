@@ -1,6 +1,6 @@
 ' The actions the main window builds for form data, favourite folders, form folders and user
 ' defined menus (GartaNiaExplorer.69/.70/.79/.80.vb), written from those callers: what the action
-' carries beyond ActionBase, and the form folder's job.
+' carries beyond ActionBase, and the form folder's jobs.
 
 Namespace ActionModel
 
@@ -53,21 +53,60 @@ Namespace ActionModel
         ''' <summary>
         ''' CreateFormFolder asks for the new form folder's name and saves the folder under the node
         ''' Id/Type, which the tree then shows; the saved folder is left in CurrentFormFolder (its id
-        ''' in ActionId). No name given: nothing is made.
+        ''' in ActionId). FormFolderAction (its properties) asks for the folder Id's name anew and saves
+        ''' it. FormFolderActionDelete (and ...MultipleDelete, the form folders selected in the
+        ''' explorer) deletes after the user has confirmed it; a folder in use (holding form data or
+        ''' other folders) is not deleted and the user is told. No name given, or not confirmed:
+        ''' nothing is done.
         ''' </summary>
         Protected Overrides Function ExecuteJob() As System.Windows.Forms.DialogResult
-            If Job <> Global.GartaNia.Fundamentals.Enums.Job.CreateFormFolder Then Return System.Windows.Forms.DialogResult.Cancel
-            Dim name As String = InputBox(Client.Label.GetLabel("@General_Name"), Client.Label.GetLabel("@General_NewFormFolder"))
-            If String.IsNullOrWhiteSpace(name) Then Return System.Windows.Forms.DialogResult.Cancel
-            Dim folder As Global.GartaNia.Fundamentals.Model.WFForm.FormFolder = Global.GartaNia.Fundamentals.Model.WFForm.FormFolder.Create(Common.MyApplication.Provider)
-            folder.Name = name.Trim()
-            folder.ParentId = Id
-            folder.ParentType = Type
-            folder.Save()
-            CurrentFormFolder = folder
-            ActionId = folder.FormFolderId
-            ActionTree.RefreshChildren(Tree, Id, Type)
+            Dim provider As Global.GartaNia.Fundamentals.Model.Provider = Common.MyApplication.Provider
+            Dim folder As Global.GartaNia.Fundamentals.Model.WFForm.FormFolder
+            Select Case Job
+                Case Global.GartaNia.Fundamentals.Enums.Job.CreateFormFolder
+                    folder = Global.GartaNia.Fundamentals.Model.WFForm.FormFolder.Create(provider)
+                    folder.ParentId = Id
+                    folder.ParentType = Type
+                    If Not AskName(folder, Client.Label.GetLabel("@General_NewFormFolder")) Then Return System.Windows.Forms.DialogResult.Cancel
+                    CurrentFormFolder = folder
+                    ActionId = folder.FormFolderId
+                    ActionTree.RefreshChildren(Tree, Id, Type)
+                Case Global.GartaNia.Fundamentals.Enums.Job.FormFolderAction
+                    folder = If(CurrentFormFolder, Global.GartaNia.Fundamentals.Model.WFForm.FormFolder.LoadById(provider, Id))
+                    If folder Is Nothing OrElse Not AskName(folder, Client.Label.GetLabel("@General_FormFolder")) Then Return System.Windows.Forms.DialogResult.Cancel
+                    ActionId = folder.FormFolderId
+                    ActionTree.RefreshChildren(Tree, ParentId, ParentType)
+                Case Global.GartaNia.Fundamentals.Enums.Job.FormFolderActionDelete, Global.GartaNia.Fundamentals.Enums.Job.FormFolderActionMultipleDelete
+                    Dim ids As New List(Of Integer) From {Id}
+                    Dim explorer = TryCast(Me.Explorer, UserInterface.OU.OUTreeExplorer)
+                    If Job = Global.GartaNia.Fundamentals.Enums.Job.FormFolderActionMultipleDelete AndAlso explorer IsNot Nothing Then
+                        ids = explorer.SelectedItems.Where(Function(i) i.Type = Global.GartaNia.Fundamentals.Enums.NodeType.FormFolder).Select(Function(i) i.Id).ToList()
+                    End If
+                    If Common.MyApplication.MsgBox(Client.Label.GetLabel("@General_DeleteFormFolder") & "?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, Client.Label.GetLabel("@General_Delete")) <> MsgBoxResult.Yes Then
+                        Return System.Windows.Forms.DialogResult.Cancel
+                    End If
+                    If ids.Any(Function(formFolderId) Global.GartaNia.Fundamentals.Model.WFForm.FormFolder.InUse(provider, formFolderId)) Then
+                        Common.MyApplication.MsgBox(Client.Label.GetLabel("@General_InUse"), MsgBoxStyle.Exclamation, Client.Label.GetLabel("@General_Delete"))
+                        Return System.Windows.Forms.DialogResult.Cancel
+                    End If
+                    For Each formFolderId As Integer In ids
+                        Global.GartaNia.Fundamentals.Model.WFForm.FormFolder.Delete(provider, formFolderId)
+                    Next
+                    ActionId = Id
+                    ActionTree.RefreshChildren(Tree, ParentId, ParentType)
+                Case Else
+                    Return System.Windows.Forms.DialogResult.Cancel
+            End Select
             Return System.Windows.Forms.DialogResult.OK
+        End Function
+
+        ''' <summary>Asks for folder's name (its own as the answer given) and saves it; False when none is given.</summary>
+        Private Shared Function AskName(folder As Global.GartaNia.Fundamentals.Model.WFForm.FormFolder, title As String) As Boolean
+            Dim name As String = InputBox(Client.Label.GetLabel("@General_Name"), title, folder.Name)
+            If String.IsNullOrWhiteSpace(name) Then Return False
+            folder.Name = name.Trim()
+            folder.Save()
+            Return True
         End Function
     End Class
 
