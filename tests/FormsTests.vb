@@ -16,6 +16,7 @@ Public Class FormsTests
         End Try
         Assert.Contains("children of @Designer_Forms: Form data" & vbLf, output)
         Assert.Contains("forms of Form data: Complaint" & vbLf, output)
+        Assert.Contains("confirm: @General_Delete: Complaint?" & vbLf, output)
         Assert.Matches("children of Legal: [^\n]*Applications", output)
         Dim data = XDocument.Load(dataFile)
         ' Drafts, made and deleted again, is gone; Applications, in use, stays.
@@ -25,6 +26,7 @@ Public Class FormsTests
         Assert.Contains("window open: False" & vbLf & "shown again: Details=Room 12, Subject=Broken window" & vbLf, output)
         Assert.Contains("delete Applications: @General_InUse" & vbLf, output)
         Assert.Contains("delete Drafts: (no message)" & vbLf, output)
+        Assert.DoesNotContain(data.Root.Element("records").Elements("Form"), Function(f) CStr(f.Attribute("name")) = "Complaint")
         Dim formData = data.Root.Element("records").Elements("FormData").Single()
         Assert.Equal({"2", CStr(folder.Attribute("formFolderId")), "<customdata><subject>Broken window</subject><details>Room 12</details></customdata>"},
                      {CStr(formData.Attribute("formId")), CStr(formData.Attribute("parentId")), CStr(formData.Attribute("customData"))})
@@ -33,7 +35,7 @@ End Class
 
 ''' <summary>
 ''' The forms explorer, opened from the administration panel: its tree's form folders, and the forms
-''' of a folder in its grid when the folder is selected. Then a new form folder under the unit Legal
+''' of a folder in its grid when the folder is selected, one of them deleted there. Then a new form folder under the unit Legal
 ''' of the main window's tree (the new form folder button), named in the client's name box. Last, form
 ''' folders deleted from the tree.
 ''' </summary>
@@ -48,6 +50,20 @@ Public Module FormsTry
         Settle(form)
         Dim grid = CType(Member(Member(form, "MetaFormExplorer"), "MetaFormTreeExplorerDataGridView"), Windows.Forms.DataGridView)
         Console.WriteLine("forms of Form data: " & OnUi(form, Function() String.Join(", ", grid.Rows.Cast(Of Windows.Forms.DataGridViewRow)().Select(Function(r) Convert.ToString(r.Cells("ItemName").Value)))))
+
+        ' The form deleted with the forms explorer's delete button (its row selected in the focused
+        ' grid), the user confirming.
+        OnUi(form, Sub()
+                       grid.Focus()
+                       grid.ClearSelection()
+                       grid.Rows(0).Selected = True
+                   End Sub)
+        Dim deleteButton = CType(Member(form, "DeleteButtonItem"), DevComponents.DotNetBar.ButtonItem)
+        form.BeginInvoke(New Windows.Forms.MethodInvoker(Sub() deleteButton.RaiseClick()))
+        Dim confirm = ExplorerTry.WaitForForm("MessageBoxForm")
+        Console.WriteLine("confirm: " & OnUi(confirm, Function() CStr(Member(confirm, "msgbox_text"))))
+        OnUi(confirm, Sub() confirm.Controls.OfType(Of Windows.Forms.Button)().First(Function(b) b.Text.Replace("&", "") = "Yes").PerformClick())
+        Threading.Thread.Sleep(3000)
 
         Dim tree = CType(Member(explorer, "OUTree"), DevComponents.AdvTree.AdvTree)
         Dim legal = ExplorerTry.ShowChildren(explorer, OnUi(explorer, Function() tree.Nodes(0)), "Legal")

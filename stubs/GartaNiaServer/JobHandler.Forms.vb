@@ -3,7 +3,8 @@
 ' folders: the forms of a designer's form folder (a group of the designer's tree, whose nodes the
 ' data's nodes hold) and the fields of a type are read from the Form and Field records of the data
 ' file, in the element form the client's model (MetaForms.Form, Field) writes; a new form folder (WFForm.FormFolder) is kept as a record
-' and as a node under its parent in the tree, renamed and deleted there (in use while it holds form data or nodes). The forms a user fills in (the new workflow form button) are
+' and as a node under its parent in the tree, renamed and deleted there (in use while it holds form data or nodes);
+' a form is deleted. The forms a user fills in (the new workflow form button) are
 ' the Form records of their type, their fields the Field records of the form (formId); filled-in form data
 ' (WFForm.FormData, its values in customData) is kept as FormData records.
 Partial Public Class JobHandler
@@ -37,6 +38,10 @@ Partial Public Class JobHandler
                 Return StoreRecord(formData, "formDataId").ToString()
             Case "FormDataLoad"
                 Return ObjectAnswer(_Data.FindRecord("FormData", "formDataId", P_(p, "formDataId")))
+            Case "Designer_Model_DeleteForm"
+                _Data.FindRecord("Form", "id", P_(p, "FormId")).Remove()
+                _Data.Save()
+                Return String.Empty
             Case "FormFolderLoad"
                 Return ObjectAnswer(_Data.FindRecord("FormFolder", "formFolderId", P_(p, "formFolderId")))
             Case "FormFolder_InUse"

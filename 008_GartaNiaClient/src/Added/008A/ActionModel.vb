@@ -259,7 +259,7 @@ Namespace ActionModel
     End Class
 
     ''' <summary>The meta form designer jobs.</summary>
-    Public Class DesignerAction
+    Partial Public Class DesignerAction
         Inherits ActionBase
     End Class
 

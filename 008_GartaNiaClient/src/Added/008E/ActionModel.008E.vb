@@ -1,6 +1,7 @@
 ' The actions the main window builds for form data, favourite folders, form folders and user
 ' defined menus (GartaNiaExplorer.69/.70/.79/.80.vb), written from those callers: what the action
-' carries beyond ActionBase, and the form folder's jobs.
+' carries beyond ActionBase, and the form folder's jobs; the forms explorer's delete of a form
+' (MetaFormsExplorerForm.4.vb).
 
 Namespace ActionModel
 
@@ -107,6 +108,27 @@ Namespace ActionModel
             folder.Name = name.Trim()
             folder.Save()
             Return True
+        End Function
+    End Class
+
+    Partial Public Class DesignerAction
+        ''' <summary>
+        ''' DeleteDesigner (the forms explorer's delete button on a form): after the user has confirmed
+        ''' it, the form Id is deleted unless it is in use (data is kept on it), which the user is told.
+        ''' </summary>
+        Protected Overrides Function ExecuteJob() As System.Windows.Forms.DialogResult
+            If Job <> Global.GartaNia.Fundamentals.Enums.Job.DeleteDesigner Then Return System.Windows.Forms.DialogResult.Cancel
+            Dim provider As Global.GartaNia.Fundamentals.Model.Provider = Common.MyApplication.Provider
+            If Common.MyApplication.MsgBox(Client.Label.GetLabel("@General_Delete") & ": " & Name & "?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, Client.Label.GetLabel("@General_Delete")) <> MsgBoxResult.Yes Then
+                Return System.Windows.Forms.DialogResult.Cancel
+            End If
+            If Global.GartaNia.Fundamentals.Model.MetaForms.Form.InUse(provider, Id) Then
+                Common.MyApplication.MsgBox(Client.Label.GetLabel("@General_InUse"), MsgBoxStyle.Exclamation, Client.Label.GetLabel("@General_Delete"))
+                Return System.Windows.Forms.DialogResult.Cancel
+            End If
+            Global.GartaNia.Fundamentals.Model.MetaForms.Form.Delete(provider, Id)
+            ActionId = Id
+            Return System.Windows.Forms.DialogResult.OK
         End Function
     End Class
 
