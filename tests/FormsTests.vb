@@ -16,7 +16,7 @@ Public Class FormsTests
         End Try
         Assert.Contains("children of @Designer_Forms: Form data" & vbLf, output)
         Assert.Contains("forms of Form data: Complaint" & vbLf, output)
-        Assert.Contains("confirm: @General_Delete: Complaint?" & vbLf, output)
+        Assert.Contains("default: True" & vbLf & "confirm: @General_Delete: Complaint?" & vbLf, output)
         Assert.Matches("children of Legal: [^\n]*Applications", output)
         Dim data = XDocument.Load(dataFile)
         ' Drafts, made and deleted again, is gone; Applications, in use, stays.
@@ -35,7 +35,7 @@ End Class
 
 ''' <summary>
 ''' The forms explorer, opened from the administration panel: its tree's form folders, and the forms
-''' of a folder in its grid when the folder is selected, one of them deleted there. Then a new form folder under the unit Legal
+''' of a folder in its grid when the folder is selected, one of them made the default and deleted there. Then a new form folder under the unit Legal
 ''' of the main window's tree (the new form folder button), named in the client's name box. Last, form
 ''' folders deleted from the tree.
 ''' </summary>
@@ -51,13 +51,16 @@ Public Module FormsTry
         Dim grid = CType(Member(Member(form, "MetaFormExplorer"), "MetaFormTreeExplorerDataGridView"), Windows.Forms.DataGridView)
         Console.WriteLine("forms of Form data: " & OnUi(form, Function() String.Join(", ", grid.Rows.Cast(Of Windows.Forms.DataGridViewRow)().Select(Function(r) Convert.ToString(r.Cells("ItemName").Value)))))
 
-        ' The form deleted with the forms explorer's delete button (its row selected in the focused
-        ' grid), the user confirming.
+        ' The form made the default of its type, then deleted, with the forms explorer's buttons (its
+        ' row selected in the focused grid), the user confirming.
         OnUi(form, Sub()
                        grid.Focus()
                        grid.ClearSelection()
                        grid.Rows(0).Selected = True
                    End Sub)
+        Dim defaultButton = CType(Member(form, "SetAsDefaultButtonItem"), DevComponents.DotNetBar.ButtonItem)
+        OnUi(form, Sub() defaultButton.RaiseClick())
+        Console.WriteLine("default: " & Global.GartaNia.Fundamentals.Model.MetaForms.Form.LoadById(Global.GartaNia.Client.Common.MyApplication.Provider, 1).IsDefault)
         Dim deleteButton = CType(Member(form, "DeleteButtonItem"), DevComponents.DotNetBar.ButtonItem)
         form.BeginInvoke(New Windows.Forms.MethodInvoker(Sub() deleteButton.RaiseClick()))
         Dim confirm = ExplorerTry.WaitForForm("MessageBoxForm")

@@ -4,7 +4,7 @@
 ' data's nodes hold) and the fields of a type are read from the Form and Field records of the data
 ' file, in the element form the client's model (MetaForms.Form, Field) writes; a new form folder (WFForm.FormFolder) is kept as a record
 ' and as a node under its parent in the tree, renamed and deleted there (in use while it holds form data or nodes);
-' a form is deleted. The forms a user fills in (the new workflow form button) are
+' a form is deleted or made the default of its type. The forms a user fills in (the new workflow form button) are
 ' the Form records of their type, their fields the Field records of the form (formId); filled-in form data
 ' (WFForm.FormData, its values in customData) is kept as FormData records.
 Partial Public Class JobHandler
@@ -40,6 +40,13 @@ Partial Public Class JobHandler
                 Return ObjectAnswer(_Data.FindRecord("FormData", "formDataId", P_(p, "formDataId")))
             Case "Designer_Model_DeleteForm"
                 _Data.FindRecord("Form", "id", P_(p, "FormId")).Remove()
+                _Data.Save()
+                Return String.Empty
+            Case "MetaForm_SetFormAsDefault"
+                ' The one default form of its type and kind.
+                For Each record As XElement In _Data.Records("Form").Where(Function(f) CStr(f.Attribute("type")) = P_(p, "type") AndAlso CStr(f.Attribute("formKind")) = P_(p, "formKind"))
+                    record.SetAttributeValue("isDefault", If(CStr(record.Attribute("id")) = P_(p, "formId"), "1", "0"))
+                Next
                 _Data.Save()
                 Return String.Empty
             Case "FormFolderLoad"

@@ -245,7 +245,8 @@ Partial Public Class JobHandler
             ' ---- the forms explorer: the form designer's forms (JobHandler.Forms.vb) ----
             Case "MetaForm_FormLoadByParentId", "MetaForm_FieldLoadByType", "MetaForm_InUse", "FormFolder_Save",
                  "MetaForm_FormLoadByTypeWithTitle", "MetaForm_FormLoadByFormId", "MetaForm_FieldLoadFieldsByFormId", "FormData_Save", "FormDataLoad",
-                 "FormFolderLoad", "FormFolder_InUse", "FormFolder_Delete", "Designer_Model_DeleteForm"
+                 "FormFolderLoad", "FormFolder_InUse", "FormFolder_Delete", "Designer_Model_DeleteForm",
+                 "MetaForm_SetFormAsDefault"
                 Return RunFormsJob(name, p, caller)
             ' ---- the Workflow Studio: names, copies, deletion, related types, permissions; event links; instances (JobHandler.Studio.vb) ----
             Case "Workflow_CheckName", "Workflow_Copy", "Workflow_Disable", "Workflow_Delete", "Workflow_LoadRelatedObjectTypeIds",

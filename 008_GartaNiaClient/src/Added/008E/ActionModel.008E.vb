@@ -1,7 +1,7 @@
 ' The actions the main window builds for form data, favourite folders, form folders and user
 ' defined menus (GartaNiaExplorer.69/.70/.79/.80.vb), written from those callers: what the action
-' carries beyond ActionBase, and the form folder's jobs; the forms explorer's delete of a form
-' (MetaFormsExplorerForm.4.vb).
+' carries beyond ActionBase, and the form folder's jobs; the forms explorer's delete of a form and
+' its set-as-default (MetaFormsExplorerForm.4/.5.vb).
 
 Namespace ActionModel
 
@@ -115,18 +115,28 @@ Namespace ActionModel
         ''' <summary>
         ''' DeleteDesigner (the forms explorer's delete button on a form): after the user has confirmed
         ''' it, the form Id is deleted unless it is in use (data is kept on it), which the user is told.
+        ''' SetDefaultForm (its set-as-default button): the form Id becomes the default form of its type
+        ''' and kind.
         ''' </summary>
         Protected Overrides Function ExecuteJob() As System.Windows.Forms.DialogResult
-            If Job <> Global.GartaNia.Fundamentals.Enums.Job.DeleteDesigner Then Return System.Windows.Forms.DialogResult.Cancel
             Dim provider As Global.GartaNia.Fundamentals.Model.Provider = Common.MyApplication.Provider
-            If Common.MyApplication.MsgBox(Client.Label.GetLabel("@General_Delete") & ": " & Name & "?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, Client.Label.GetLabel("@General_Delete")) <> MsgBoxResult.Yes Then
-                Return System.Windows.Forms.DialogResult.Cancel
-            End If
-            If Global.GartaNia.Fundamentals.Model.MetaForms.Form.InUse(provider, Id) Then
-                Common.MyApplication.MsgBox(Client.Label.GetLabel("@General_InUse"), MsgBoxStyle.Exclamation, Client.Label.GetLabel("@General_Delete"))
-                Return System.Windows.Forms.DialogResult.Cancel
-            End If
-            Global.GartaNia.Fundamentals.Model.MetaForms.Form.Delete(provider, Id)
+            Select Case Job
+                Case Global.GartaNia.Fundamentals.Enums.Job.DeleteDesigner
+                    If Common.MyApplication.MsgBox(Client.Label.GetLabel("@General_Delete") & ": " & Name & "?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, Client.Label.GetLabel("@General_Delete")) <> MsgBoxResult.Yes Then
+                        Return System.Windows.Forms.DialogResult.Cancel
+                    End If
+                    If Global.GartaNia.Fundamentals.Model.MetaForms.Form.InUse(provider, Id) Then
+                        Common.MyApplication.MsgBox(Client.Label.GetLabel("@General_InUse"), MsgBoxStyle.Exclamation, Client.Label.GetLabel("@General_Delete"))
+                        Return System.Windows.Forms.DialogResult.Cancel
+                    End If
+                    Global.GartaNia.Fundamentals.Model.MetaForms.Form.Delete(provider, Id)
+                Case Global.GartaNia.Fundamentals.Enums.Job.SetDefaultForm
+                    Dim form As Global.GartaNia.Fundamentals.Model.MetaForms.Form = Global.GartaNia.Fundamentals.Model.MetaForms.Form.LoadById(provider, Id)
+                    If form Is Nothing Then Return System.Windows.Forms.DialogResult.Cancel
+                    Global.GartaNia.Fundamentals.Model.MetaForms.Form.SetFormAsDefault(provider, Id, form.Type, form.FormKind)
+                Case Else
+                    Return System.Windows.Forms.DialogResult.Cancel
+            End Select
             ActionId = Id
             Return System.Windows.Forms.DialogResult.OK
         End Function
