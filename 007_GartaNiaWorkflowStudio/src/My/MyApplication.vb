@@ -366,7 +366,7 @@ Namespace My
                 bindings.UseDefaultWebProxy = GetAttribValue("useDefaultWebProxy", nodeBindings, "true")
 
                 bindings.Security.Mode = CType([Enum].Parse(GetType(BasicHttpSecurityMode), GetAttribValue("mode", nodeSecurity, BasicHttpSecurityMode.TransportCredentialOnly)), BasicHttpSecurityMode)
-                bindings.Security.Transport.ClientCredentialType = CType([Enum].Parse(GetType(HttpClientCredentialType), GetAttribValue("clientCredentialType", nodeBindings, HttpClientCredentialType.Windows)), HttpClientCredentialType)
+                bindings.Security.Transport.ClientCredentialType = CType([Enum].Parse(GetType(HttpClientCredentialType), GetAttribValue("clientCredentialType", nodeTransport, HttpClientCredentialType.Windows)), HttpClientCredentialType)
 
             Catch ex As Exception
                 GartaNia.Fundamentals.Model.Log.LogException.Log(_Provider, ex.ToString, ExceptionType.WFStudio, True)
