@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Windows.Forms
 Imports GartaNia.Fundamentals.Enums
 Imports GartaNia.Workflow.Studio
 Imports GartaNia.Workflow.ActivitiesV1.WebService
@@ -23,7 +24,7 @@ Partial Public Class StudioTests
                      studio.RefreshButtonItem.RaiseClick()
                      SelectInstance(studio.MonitorArea, 1)
                      Assert.True(studio.MonitorLocateButtonItem.Enabled)
-                     Assert.Throws(Of ComponentModel.Win32Exception)(Sub() studio.MonitorLocateButtonItem.RaiseClick())
+                     Assert.Throws(Of System.ComponentModel.Win32Exception)(Sub() studio.MonitorLocateButtonItem.RaiseClick())
                  End Sub)
         Dim item = XElement.Load(link).Element("item")
         Assert.Equal({"2026-0001-1", "1000", "Document"}, {CStr(item.Attribute("number")), CStr(item.Attribute("recordId")), CStr(item.Attribute("type"))})
@@ -71,6 +72,51 @@ Partial Public Class StudioTests
             configPath.SetValue(app, String.Empty)
             File.Delete(config)
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' The event manager for each other kind of record of its panel: the kind's event linked to its workflow
+    ''' for the last type of that kind (form data: no workflow forms here, so for all), all saved at once;
+    ''' Refresh shows each link again, and each condition names the kind's type field.
+    ''' </summary>
+    <Fact>
+    Public Sub EventManagerLinksAWorkflowForEachKindOfRecord()
+        Dim kinds = {TableId.File, TableId.Company, TableId.Person, TableId.FormData, TableId.Notification}
+        Dim shown As New List(Of String)
+        InStudio(Sub(studio)
+                     studio.MainRibbonControl.SelectedRibbonTabItem = studio.EventManagerRibbonTabItem
+                     Dim area = studio.EventManagerAreaManager
+                     Dim events = DirectCast(Member(area.EventWorkflowReferences, "SystemEventsListView"), ListView)
+                     Dim workflows = DirectCast(Member(area.EventWorkflowReferences, "WorkflowsListView"), ListView)
+                     Dim types = DirectCast(Member(area.EventWorkflowReferences, "ObjectTypesListView"), ListView)
+                     For Each pass In {"link", "show"}
+                         For Each kind In kinds
+                             area.GartaNiaObjectItemPanel.TableId = kind
+                             events.Items(0).Selected = True
+                             workflows.Items(0).Selected = True
+                             If pass = "show" Then
+                                 shown.Add(events.Items(0).Text & ": " & Checked(workflows) & " / " & Checked(types))
+                             Else
+                                 workflows.Items(0).Checked = True
+                                 If types.Items.Count > 1 Then
+                                     types.Items(0).Checked = False
+                                     types.Items(types.Items.Count - 1).Checked = True
+                                 End If
+                             End If
+                         Next
+                         If pass = "link" Then
+                             studio.EventManagerSaveButtonItem.RaiseClick()
+                             studio.EventManagerUndoButtonItem.RaiseClick()
+                         End If
+                     Next
+                 End Sub)
+        Assert.Equal({"File created: File closing / Case", "Company created: Customer welcome / Suppliers", "Person created: Contact check / Suppliers",
+                      "Form data created: Form handling / @General_All", "Notification created: Notification follow-up / Review"}, shown)
+        Dim conditions = Global.GartaNia.Fundamentals.Model.Workflow.WorkflowSystemEvent.LoadAll(_provider).Where(Function(link) link.SystemEventId >= 4).
+            OrderBy(Function(link) link.SystemEventId).Select(Function(link) link.Condition).ToArray()
+        Assert.Equal(5, conditions.Length)
+        Assert.Equal({"Project_FileType", "Company_ContactList", "Person_ContactList", "", "Task_Type"},
+                     conditions.Select(Function(condition) Text.RegularExpressions.Regex.Match(condition, "nameMember='(\w+)'").Groups(1).Value))
     End Sub
 
 End Class

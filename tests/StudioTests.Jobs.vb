@@ -313,7 +313,7 @@ Partial Public Class StudioTests
         Assert.False(createEnabled)
         Assert.Contains("Workflow_NameMustBeFilled", nameError)
         Assert.Contains("Workflow_NotValidExportFile", importMessage)
-        Assert.Equal(3, Global.GartaNia.Fundamentals.Model.Workflow.Workflow.LoadAll(_provider, False).Count)
+        Assert.Equal(7, Global.GartaNia.Fundamentals.Model.Workflow.Workflow.LoadAll(_provider, False).Count)
     End Sub
 
     ' ---- driving the studio ----

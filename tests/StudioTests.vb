@@ -61,6 +61,8 @@ Partial Public Class StudioTests
     Private Sub InStudio(work As Action(Of ManagementStudio))
         Dim app = Global.GartaNia.Workflow.Studio.My.Application
         Dim licenceFields = PutLicenceBehindTheChecks(app)
+        ' Mono's file dialogs open in the folder they last used, at first the Desktop, which must exist.
+        Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory))
         Dim previousSettingsProvider = Settings.SharedProvider
         ' demo's connection, as the start's log-on (RecreateProvidersForUser) makes it once its login form has found
         ' the user: to the custom server (the stand-in), the studio's login mode.

@@ -142,13 +142,13 @@ Public Class EventManagerAreaManager
   End Sub
 
   Private Sub SetConditionGroupboxLabel()
-    If CurrentTableId = TableId.Contact OrElse CurrentTableId = TableId.Company Then
+    If CurrentTableId = TableId.Person OrElse CurrentTableId = TableId.Company Then
       EventWorkflowReferences.ConditionGroupLabel = Label.GetLabel("@addressbook_contacttype", My.MyApplication.Provider)
     ElseIf CurrentTableId = TableId.Document Then
       EventWorkflowReferences.ConditionGroupLabel = Label.GetLabel("@General_DocumentType", My.MyApplication.Provider)
     Else
-      ' Tables other than Contact, Company and Document take their label key from the enum name,
-      ' so Task gives "@Types_Task".
+      ' Tables other than Person, Company and Document take their label key from the enum name,
+      ' so Notification gives "@Types_Notification".
       EventWorkflowReferences.ConditionGroupLabel = Label.GetLabel("@Types_" & CurrentTableId.ToString, My.MyApplication.Provider)
     End If
   End Sub
@@ -245,15 +245,16 @@ Public Class EventManagerAreaManager
   End Sub
 
   Private Sub LoadObjectTypes()
-    ' Only these six tables get entries, so indexing ObjectTypes by any other table id throws
-    ' KeyNotFoundException. Contact and Company load the same contact types into separate lists.
+    ' Only these six tables (the record kinds of the panel) get entries, so indexing ObjectTypes by any
+    ' other table id throws KeyNotFoundException. Person and Company load the same contact types into
+    ' separate lists.
     ObjectTypes = New Dictionary(Of TableId, ArrayList)
     ObjectTypes(TableId.Document) = New ArrayList(Model.DocumentType.LoadAllGeneral(My.MyApplication.Provider, DocumentTypeAccessibility.All))
-    ObjectTypes(TableId.Project) = New ArrayList(Model.FileType.LoadAll(My.MyApplication.Provider))
-    ObjectTypes(TableId.Contact) = New ArrayList(ContactType.LoadAll(My.MyApplication.Provider))
+    ObjectTypes(TableId.File) = New ArrayList(Model.FileType.LoadAll(My.MyApplication.Provider))
+    ObjectTypes(TableId.Person) = New ArrayList(ContactType.LoadAll(My.MyApplication.Provider))
     ObjectTypes(TableId.Company) = New ArrayList(ContactType.LoadAll(My.MyApplication.Provider))
-    ObjectTypes(TableId.Workflow) = New ArrayList(MetaForms.Form.LoadByType(My.MyApplication.Provider, Enums.Designer.FormType.Workflow, MetaForms.Form.SortType.ByName))
-    ObjectTypes(TableId.Task) = New ArrayList(TaskType.LoadAll(My.MyApplication.Provider))
+    ObjectTypes(TableId.FormData) = New ArrayList(MetaForms.Form.LoadByType(My.MyApplication.Provider, Enums.Designer.FormType.Workflow, MetaForms.Form.SortType.ByName))
+    ObjectTypes(TableId.Notification) = New ArrayList(TaskType.LoadAll(My.MyApplication.Provider))
   End Sub
 
   Private Sub LoadWorkflowSystemEvents()
@@ -276,7 +277,7 @@ Public Class EventManagerAreaManager
 
   ''' <summary>
   ''' Builds the condition stored on a link: a header, one row per checked type, then the footer.
-  ''' With no types checked only the header and footer are written. For Task with type ids 4 and 7
+  ''' With no types checked only the header and footer are written. For Notification with type ids 4 and 7
   ''' there are two rows, each naming Task_Type with typeMember 8005, and with conditionCell
   ''' valueMember 4 and 7 and displayMember "Type 4" and "Type 7".
   ''' </summary>
@@ -289,15 +290,15 @@ Public Class EventManagerAreaManager
       Select Case targetTableId
         Case TableId.Document
           values = {CInt(targetTableId), "Document_Document_Type", 2004, objectTypeId}
-        Case TableId.Project
+        Case TableId.File
           values = {CInt(targetTableId), "Project_FileType", 1049, objectTypeId}
-        Case TableId.Contact
+        Case TableId.Person
           values = {CInt(targetTableId), "Person_ContactList", 7017, objectTypeId}
         Case TableId.Company
           values = {CInt(targetTableId), "Company_ContactList", 6014, objectTypeId}
-        Case TableId.Workflow
+        Case TableId.FormData
           values = {CInt(targetTableId), "WfForm_FormId", 9006, objectTypeId}
-        Case TableId.Task
+        Case TableId.Notification
           values = {CInt(targetTableId), "Task_Type", 8005, objectTypeId}
         Case TableId.Tag
           'ignore
