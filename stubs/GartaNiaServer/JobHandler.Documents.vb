@@ -174,8 +174,7 @@ Partial Public Class JobHandler
     End Function
 
     Private Function AddDocument(ByVal document As XElement, ByVal caller As CallContext) As Integer
-        Dim id As Integer = _Data.Nodes.Concat(_Data.Records("RecycleBinItem").Elements()).Where(Function(n) CStr(n.Attribute("nodeType")) = NODETYPE_DOCUMENT.ToString()).
-                                  Select(Function(n) CInt(n.Attribute("id"))).DefaultIfEmpty(0).Max() + 1
+        Dim id As Integer = NextDocumentId()
         document.SetAttributeValue("id", id)
         document.SetAttributeValue("guid", Guid.NewGuid().ToString())
         Stamp(document, caller, True)
@@ -187,6 +186,12 @@ Partial Public Class JobHandler
                                    New XAttribute("FileID", If(CStr(document.Attribute("fileId")), "0")), New XAttribute("fileSize", 0),
                                    New XAttribute("isOffline", 0), New XAttribute("offlineState", 0), New XAttribute("majorVersion", 0), New XAttribute("minorVersion", 0)))
         Return id
+    End Function
+
+    ''' <summary>The next document id: past those of the tree and of the recycle bin's documents.</summary>
+    Private Function NextDocumentId() As Integer
+        Return _Data.Nodes.Concat(_Data.Records("RecycleBinItem").Elements()).Where(Function(n) CStr(n.Attribute("nodeType")) = NODETYPE_DOCUMENT.ToString()).
+            Select(Function(n) CInt(n.Attribute("id"))).DefaultIfEmpty(0).Max() + 1
     End Function
 
     ''' <summary>The versions of the document, the oldest first.</summary>

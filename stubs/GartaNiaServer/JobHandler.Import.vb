@@ -173,8 +173,7 @@ Partial Public Class JobHandler
         End If
         If content Is Nothing Then Throw New ArgumentException("The document's content was neither uploaded nor found at " & uploadFileName & ".", "document")
 
-        Dim id As Integer = _Data.Nodes.Where(Function(n) CStr(n.Attribute("nodeType")) = NODETYPE_DOCUMENT.ToString()).
-                                  Select(Function(n) CInt(n.Attribute("id"))).DefaultIfEmpty(0).Max() + 1
+        Dim id As Integer = NextDocumentId()
         Dim user As XElement = _Data.FindUser("userId", CallerUserId(caller))
         Dim now As String = DateTime.UtcNow.ToString("u")
         document.SetAttributeValue("id", id)

@@ -14,7 +14,8 @@ Partial Public Class JobHandler
             Case "GetOrganizationHierachyByParent"
                 Dim parentId As Integer = CInt(P_(p, "parentId"))
                 Dim parentType As Integer = CInt(P_(p, "parentType"))
-                Return ListAnswer(_Data.Nodes.Where(Function(n) IsChildOf(n, parentId, parentType)).Select(Function(n) HierarchyItem(n)).Where(Function(i) i IsNot Nothing))
+                Return ListAnswer(_Data.Nodes.Where(Function(n) IsChildOf(n, parentId, parentType)).Select(Function(n) HierarchyItem(n)).Where(Function(i) i IsNot Nothing).
+                                  Concat(ShortcutAndRecycleBinItems(parentId, parentType)))
         End Select
         Return Nothing
     End Function

@@ -256,6 +256,11 @@ Partial Public Class JobHandler
                  "GetIsDocumentDeleted", "LoadAllDocumentStatus", "SaveCheckOutInfo"
                 Return RunAddinJob(name, p, caller)
 
+            ' ---- the client's shortcuts to files and documents, favourites (JobHandler.Shortcuts.vb) ----
+            Case "ShortCut_Save", "ShortCut_Exists", "ShortCut_LoadShortCutId", "ShortCut_Delete",
+                 "FavouriteContent_Save", "FavouriteFolder_Save", "FavouriteFolder_LoadById", "FavouriteFolder_Delete"
+                Return RunShortcutsJob(name, p, caller)
+
             ' ---- what the user may do on a record (JobHandler.Permission.vb) ----
             Case "LoadPermission", "HasPermission"
                 Return RunPermissionJob(name, p, caller)

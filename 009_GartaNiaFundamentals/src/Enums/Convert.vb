@@ -78,8 +78,16 @@ Public Class Convert
     Select Case nodeType
       Case NodeType.CaseTitle
         Return GartaNia.Fundamentals.Enums.TableId.CaseTitle
-      Case NodeType.Document
+      Case NodeType.Document, NodeType.ShortCutDocument
         Return GartaNia.Fundamentals.Enums.TableId.Document
+      Case NodeType.OU
+        Return GartaNia.Fundamentals.Enums.TableId.OU
+      Case NodeType.OUFolder
+        Return GartaNia.Fundamentals.Enums.TableId.OUFolder
+      Case NodeType.File, NodeType.ShortCutFile
+        Return GartaNia.Fundamentals.Enums.TableId.File
+      Case NodeType.FileFolder
+        Return GartaNia.Fundamentals.Enums.TableId.FileFolder
       Case NodeType.Project
         Return GartaNia.Fundamentals.Enums.TableId.Project
       Case NodeType.Criteria

@@ -226,6 +226,38 @@ Namespace ActionModel
         Public Shared Function CheckType(type As Fundamentals.Enums.NodeType) As Boolean
             Return AllowedNodeTypes.Contains(type)
         End Function
+
+        ''' <summary>
+        ''' SERVER_FEVOUIRITE_ADD_CONTENT adds the item Id/Type to the user's favourites (their root),
+        ''' SERVER_FEVOUIRITE_ADD_MULTI each item selected in the explorer; ADD_FOLDER_FAVOURITE makes
+        ''' a favourite folder of the user with the name the user gives (none given, nothing is
+        ''' made). OK when saved; the id of the last saved in ActionId.
+        ''' </summary>
+        Protected Overrides Function ExecuteJob() As DialogResult
+            Dim provider As Fundamentals.Model.Provider = Common.MyApplication.Provider
+            Select Case Job
+                Case Fundamentals.Enums.Job.SERVER_FEVOUIRITE_ADD_CONTENT, Fundamentals.Enums.Job.SERVER_FEVOUIRITE_ADD_MULTI
+                    Dim ouExplorer As UserInterface.OU.OUTreeExplorer = TryCast(Explorer, UserInterface.OU.OUTreeExplorer)
+                    Dim items As IEnumerable(Of KeyValuePair(Of Integer, Fundamentals.Enums.NodeType)) = {New KeyValuePair(Of Integer, Fundamentals.Enums.NodeType)(Id, Type)}
+                    If Job = Fundamentals.Enums.Job.SERVER_FEVOUIRITE_ADD_MULTI AndAlso ouExplorer IsNot Nothing Then
+                        items = ouExplorer.SelectedItems.Select(Function(item) New KeyValuePair(Of Integer, Fundamentals.Enums.NodeType)(item.Id, item.Type)).ToList()
+                    End If
+                    For Each item In items.Where(Function(i) CheckType(i.Value))
+                        ActionId = Fundamentals.Model.Favourites.FavouriteContent.SaveContentItem(provider, item.Key, Fundamentals.Enums.Convert.NodeTypeToTableId(item.Value), 0, Fundamentals.Enums.NodeType.FavouritesRoot)
+                    Next
+                    Return If(ActionId > 0, DialogResult.OK, DialogResult.Cancel)
+                Case Fundamentals.Enums.Job.ADD_FOLDER_FAVOURITE
+                    Dim name As String = InputBox(Label.GetLabel("@General_Name"), Label.GetLabel("@General_FavouriteFolders"))
+                    If String.IsNullOrWhiteSpace(name) Then Return DialogResult.Cancel
+                    Dim folder As Fundamentals.Model.Favourites.FavouriteFolder = Fundamentals.Model.Favourites.FavouriteFolder.Create(provider)
+                    folder.Name = name.Trim()
+                    folder.ParentId = Fundamentals.Model.Favourites.FavouriteContent.PARENT_ROOT_FAVOURITE_FOLDERID
+                    folder.UserId = provider.UserId
+                    ActionId = folder.Save()
+                    Return DialogResult.OK
+            End Select
+            Return DialogResult.Cancel
+        End Function
     End Class
 
     ''' <summary>Copies, cuts and pastes nodes through the clipboard.</summary>
@@ -298,9 +330,59 @@ Namespace ActionModel
         Inherits ActionBase
     End Class
 
-    ''' <summary>The shortcut jobs.</summary>
+    ''' <summary>
+    ''' The shortcut jobs: CreateShortCutForFile and CreateShortCutForDocument make, in the node
+    ''' Id/Type, a shortcut to the file or document the user picks (one that is there already is
+    ''' refused with the client's message); ShortCutFileActionDelete and ShortCutDocumentActionDelete
+    ''' delete the shortcut to the file or document Id in the node ParentId/ParentType once the user
+    ''' has confirmed it. OK when done; the tree and the explorer then show that node's content again.
+    ''' </summary>
     Public Class ShortCutAction
         Inherits ActionBase
+
+        Protected Overrides Function ExecuteJob() As DialogResult
+            Select Case Job
+                Case Fundamentals.Enums.Job.CreateShortCutForFile
+                    Return CreateShortcut(Fundamentals.Enums.NodeType.File, Fundamentals.Enums.TableId.File, "@File_NewShortCut")
+                Case Fundamentals.Enums.Job.CreateShortCutForDocument
+                    Return CreateShortcut(Fundamentals.Enums.NodeType.Document, Fundamentals.Enums.TableId.Document, "@Document_NewShortCut")
+                Case Fundamentals.Enums.Job.ShortCutFileActionDelete
+                    Return DeleteShortcut(Fundamentals.Enums.TableId.File)
+                Case Fundamentals.Enums.Job.ShortCutDocumentActionDelete
+                    Return DeleteShortcut(Fundamentals.Enums.TableId.Document)
+            End Select
+            Return DialogResult.Cancel
+        End Function
+
+        Private Function CreateShortcut(targetType As Fundamentals.Enums.NodeType, tableId As Fundamentals.Enums.TableId, caption As String) As DialogResult
+            Dim target As Fundamentals.Model.Nodes.NodeBase = Global.GartaNia.Client.Forms.TreeOrganization.NodeSelectForm.Prompt(Label.GetLabel(caption), Nothing, targetType)
+            If target Is Nothing Then Return DialogResult.Cancel
+            Dim shortcut As Fundamentals.Model.Shortcut.Shortcut = Fundamentals.Model.Shortcut.Shortcut.Create(Common.MyApplication.Provider)
+            shortcut.NodeId = Id
+            shortcut.NodeType = Type
+            shortcut.TableId = tableId
+            shortcut.RecordId = target.Id
+            If shortcut.Exists() Then
+                Common.MyApplication.MsgBox(Label.GetLabel("@general_shortcutexists"), MsgBoxStyle.Exclamation)
+                Return DialogResult.Cancel
+            End If
+            If shortcut.Save() <= 0 Then Return DialogResult.Cancel
+            ActionId = shortcut.ShortCutId
+            DocumentAction.ShowResultOf(Me, Id, Type)
+            Return DialogResult.OK
+        End Function
+
+        Private Function DeleteShortcut(tableId As Fundamentals.Enums.TableId) As DialogResult
+            If Common.MyApplication.MsgBox(Label.GetLabel("@General_Delete") & ": " & Name, MsgBoxStyle.YesNo Or MsgBoxStyle.Question, Label.GetLabel("@General_Delete")) <> MsgBoxResult.Yes Then
+                Return DialogResult.Cancel
+            End If
+            Dim shortCutId As Integer = If(CurrentShortcutId > 0, CurrentShortcutId, Fundamentals.Model.Shortcut.Shortcut.LoadShortCutId(Common.MyApplication.Provider, ParentId, ParentType, Id, tableId))
+            If shortCutId <= 0 Then Return DialogResult.Cancel
+            Fundamentals.Model.Shortcut.Shortcut.Delete(Common.MyApplication.Provider, shortCutId)
+            ActionId = shortCutId
+            DocumentAction.ShowResultOf(Me, ParentId, ParentType)
+            Return DialogResult.OK
+        End Function
     End Class
 
     ''' <summary>The OU jobs.</summary>

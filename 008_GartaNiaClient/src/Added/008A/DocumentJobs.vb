@@ -57,8 +57,13 @@ Namespace ActionModel
 
         ''' <summary>Shows the job's result: the children of the node nodeId/nodeType in the tree, and the explorer's rows.</summary>
         Private Sub ShowResult(nodeId As Integer, nodeType As Fundamentals.Enums.NodeType)
-            ActionTree.RefreshChildren(Tree, nodeId, nodeType)
-            Dim ouExplorer As UserInterface.OU.OUTreeExplorer = TryCast(Explorer, UserInterface.OU.OUTreeExplorer)
+            ShowResultOf(Me, nodeId, nodeType)
+        End Sub
+
+        ''' <summary>Shows the result of the action's job: the children of the node nodeId/nodeType in its tree, and its explorer's rows.</summary>
+        Friend Shared Sub ShowResultOf(action As ActionBase, nodeId As Integer, nodeType As Fundamentals.Enums.NodeType)
+            ActionTree.RefreshChildren(action.Tree, nodeId, nodeType)
+            Dim ouExplorer As UserInterface.OU.OUTreeExplorer = TryCast(action.Explorer, UserInterface.OU.OUTreeExplorer)
             If ouExplorer IsNot Nothing Then ouExplorer.RefreshGrid(True, True, keepSelection:=True)
         End Sub
 

@@ -41,9 +41,36 @@ Namespace ActionModel
         End Function
     End Class
 
-    ''' <summary>The jobs on a favourite folder.</summary>
+    ''' <summary>
+    ''' The jobs on the favourite folder Id: FavouriteFolderAction (its properties) renames it to
+    ''' the name the user gives (none given, nothing changes); FavouriteFolderActionDelete deletes
+    ''' it once the user has confirmed it. OK when done; the tree then shows its parent's content again.
+    ''' </summary>
     Public Class FavouriteFolderAction
         Inherits ActionBase
+
+        Protected Overrides Function ExecuteJob() As System.Windows.Forms.DialogResult
+            Dim provider As Global.GartaNia.Fundamentals.Model.Provider = Common.MyApplication.Provider
+            Select Case Job
+                Case Global.GartaNia.Fundamentals.Enums.Job.FavouriteFolderAction
+                    Dim folder As Global.GartaNia.Fundamentals.Model.Favourites.FavouriteFolder = Global.GartaNia.Fundamentals.Model.Favourites.FavouriteFolder.LoadById(provider, Id)
+                    If folder Is Nothing Then Return System.Windows.Forms.DialogResult.Cancel
+                    Dim name As String = InputBox(Client.Label.GetLabel("@General_Name"), Client.Label.GetLabel("@General_FavouriteFolders"), folder.Name)
+                    If String.IsNullOrWhiteSpace(name) Then Return System.Windows.Forms.DialogResult.Cancel
+                    folder.Name = name.Trim()
+                    folder.Save()
+                Case Global.GartaNia.Fundamentals.Enums.Job.FavouriteFolderActionDelete
+                    If Common.MyApplication.MsgBox(Client.Label.GetLabel("@General_Delete") & ": " & Name, MsgBoxStyle.YesNo Or MsgBoxStyle.Question, Client.Label.GetLabel("@General_Delete")) <> MsgBoxResult.Yes Then
+                        Return System.Windows.Forms.DialogResult.Cancel
+                    End If
+                    Global.GartaNia.Fundamentals.Model.Favourites.FavouriteFolder.Delete(provider, Id)
+                Case Else
+                    Return System.Windows.Forms.DialogResult.Cancel
+            End Select
+            ActionId = Id
+            ActionTree.RefreshChildren(Tree, ParentId, ParentType)
+            Return System.Windows.Forms.DialogResult.OK
+        End Function
     End Class
 
     Partial Public Class FormFolderAction

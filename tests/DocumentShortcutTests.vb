@@ -1,0 +1,165 @@
+Imports System.IO
+Imports System.Windows.Forms
+
+' The client's shortcuts and its recycle bin (issue 17) in GartaNiaExplorer behind its licence
+' checks, against the application-server stand-in: each job runs in a log-in of its own (its Try
+' module, in the client's process), from the main window's own ribbon buttons, tree and grid, and
+' is read back from the stand-in's data; each next log-in first lists what the one before made.
+Public Class DocumentShortcutTests
+    Implements IClassFixture(Of DocumentShortcutTests.Run)
+
+    ''' <summary>One stand-in and one log-in a job, in this order, for every test.</summary>
+    Public Class Run
+        Public ReadOnly Data As String = ServerStandIn.CopyData()
+        Public ReadOnly Output As New Dictionary(Of String, String)
+
+        Public Sub New()
+            Dim port = ServerStandIn.FreePort()
+            Dim server = ServerStandIn.Start(port, Data, ServerStandIn.LogTo("DocumentShortcutTests.server.log"))
+            Try
+                For Each job In {"CreateFileShortcut", "CreateDocumentShortcut", "DeleteDocumentShortcut", "RestoreDocument", "AddToFavourites"}
+                    Output(job) = ExplorerTry.RunInOwnProcess(port, job)
+                Next
+            Finally
+                If Not server.HasExited Then server.Kill()
+            End Try
+            File.WriteAllText(Path.Combine(Path.GetTempPath(), "DocumentShortcutTests.client.log"), String.Join(vbLf, Output.Select(Function(o) $"---- {o.Key} ----{vbLf}{o.Value}")))
+        End Sub
+
+        Public Function Records(name As String) As IEnumerable(Of XElement)
+            Return XDocument.Load(Data).Root.Element("records").Elements(name)
+        End Function
+    End Class
+
+    Private ReadOnly _Run As Run
+
+    Public Sub New(run As Run)
+        _Run = run
+    End Sub
+
+    <Fact>
+    Public Sub CreateFileShortcut_SavesAShortcutToThePickedFileInTheUnit()
+        Assert.Contains("children of Legal: Contracts, 2026-0002 Annual accounts", _Run.Output("CreateFileShortcut"))
+        Assert.Contains("again: children of Legal: Contracts, 2026-0002 Annual accounts", _Run.Output("CreateDocumentShortcut"))
+        Assert.Single(_Run.Records("Shortcut"), Function(s) CStr(s.Attribute("nodeId")) = "2" AndAlso CStr(s.Attribute("nodeType")) = "1" AndAlso CStr(s.Attribute("recordId")) = "101")
+    End Sub
+
+    <Fact>
+    Public Sub CreateDocumentShortcut_ListsThePickedDocumentInTheFile()
+        Assert.Contains("documents of 2026-0001 Office lease: Lease agreement, Floor plan, Draft lease amendment, Balance sheet", _Run.Output("CreateDocumentShortcut"))
+        Assert.Contains("again: documents of 2026-0001 Office lease: Lease agreement, Floor plan, Draft lease amendment, Balance sheet", _Run.Output("DeleteDocumentShortcut"))
+    End Sub
+
+    <Fact>
+    Public Sub DeleteDocumentShortcut_RemovesTheShortcutAndKeepsTheDocument()
+        Assert.Contains("shortcut deleted: documents of 2026-0001 Office lease: Lease agreement, Floor plan, Draft lease amendment" & vbLf, _Run.Output("DeleteDocumentShortcut").Replace(vbCr, ""))
+        Assert.DoesNotContain(_Run.Records("Shortcut"), Function(s) CStr(s.Attribute("recordId")) = "1002")
+        Assert.Equal("0", If(CStr(_Run.Records("Document").Single(Function(d) CStr(d.Attribute("id")) = "1002").Attribute("deleted")), "0"))
+    End Sub
+
+    <Fact>
+    Public Sub RestoreDocument_FromTheRecycleBinTabPutsItBackInItsFile()
+        Dim output = _Run.Output("RestoreDocument")
+        Assert.Contains("recycle bin: documents of Today: Floor plan", output)
+        Assert.Contains("restored: documents of 2026-0001 Office lease: Lease agreement, Draft lease amendment, Floor plan", output)
+        Assert.Equal("0", CStr(_Run.Records("Document").Single(Function(d) CStr(d.Attribute("id")) = "1001").Attribute("deleted")))
+        Assert.Empty(_Run.Records("RecycleBinItem"))
+    End Sub
+
+    <Fact>
+    Public Sub AddToFavourites_SavesTheSelectedDocumentAmongTheUsersFavourites()
+        Assert.Contains("added to favourites: OK", _Run.Output("AddToFavourites"))
+        Assert.Single(_Run.Records("FavouriteContent"), Function(c) CStr(c.Attribute("recordId")) = "1000" AndAlso CStr(c.Attribute("tableId")) = "10" AndAlso CStr(c.Attribute("userId")) = "1")
+    End Sub
+End Class
+
+''' <summary>Picks the node at the path of names in the open node picker (NodeSelectForm) and presses OK.</summary>
+Public Module ShortcutTry
+    Public Sub Pick(ParamArray path As String())
+        Dim picker = DocumentJobsTry.WaitFor("NodeSelectForm")
+        Threading.Thread.Sleep(1000)
+        OnUi(picker, Sub()
+                         Dim tree = CType(Member(picker, "TreeControl"), TreeView)
+                         Dim node As TreeNode = Nothing
+                         Dim nodes = tree.Nodes
+                         For Each name In path
+                             node = nodes.Cast(Of TreeNode)().First(Function(n) n.Text = name)
+                             node.Expand()
+                             nodes = node.Nodes
+                         Next
+                         tree.SelectedNode = node
+                         CType(Member(picker, "OKButton"), Button).PerformClick()
+                     End Sub)
+        DocumentJobsTry.WaitClosed(picker)
+    End Sub
+
+    ''' <summary>Answers the open message box with the button of that text.</summary>
+    Public Sub Answer(text As String)
+        Dim box = DocumentJobsTry.WaitFor("MessageBoxForm")
+        OnUi(box, Sub() box.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = text).PerformClick())
+        DocumentJobsTry.WaitClosed(box)
+    End Sub
+
+    Public ReadOnly OfficeLease As String() = {"Example Ltd", "Legal", "Contracts", "2026-0001 Office lease"}
+End Module
+
+''' <summary>The file shortcut button on the unit Legal: a shortcut to the annual accounts file.</summary>
+Public Module CreateFileShortcutTry
+    Public Sub Run(explorer As Form)
+        DocumentJobsTry.SelectNode(explorer, "Example Ltd", "Legal")
+        DocumentJobsTry.Click(explorer, "FileShortCutCreateButton")
+        ShortcutTry.Pick("Example Ltd", "Finance", "2026-0002 Annual accounts")
+        Console.WriteLine(DocumentJobsTry.WaitForText(Function() DocumentJobsTry.Children(explorer, DocumentJobsTry.SelectNode(explorer, "Example Ltd", "Legal")), "Annual accounts"))
+    End Sub
+End Module
+
+''' <summary>The document shortcut button on the office lease file: a shortcut to the balance sheet.</summary>
+Public Module CreateDocumentShortcutTry
+    Public Sub Run(explorer As Form)
+        Console.WriteLine("again: " & DocumentJobsTry.Children(explorer, DocumentJobsTry.SelectNode(explorer, "Example Ltd", "Legal")))
+        DocumentJobsTry.SelectNode(explorer, ShortcutTry.OfficeLease)
+        DocumentJobsTry.Click(explorer, "DocumentShortCutButton")
+        ShortcutTry.Pick("Example Ltd", "Finance", "2026-0002 Annual accounts", "Balance sheet")
+        Console.WriteLine(DocumentJobsTry.WaitForText(Function() DocumentJobsTry.GridItems(explorer), "Balance sheet"))
+    End Sub
+End Module
+
+''' <summary>The shortcut to the balance sheet deleted from the office lease file's grid (the user confirms).</summary>
+Public Module DeleteDocumentShortcutTry
+    Public Sub Run(explorer As Form)
+        DocumentJobsTry.SelectDocument(explorer, "Balance sheet", ShortcutTry.OfficeLease)
+        Console.WriteLine("again: " & DocumentJobsTry.GridItems(explorer))
+        DocumentJobsTry.Click(explorer, "DeleteButtonItem")
+        ShortcutTry.Answer("Yes")
+        Threading.Thread.Sleep(2000)
+        Console.WriteLine("shortcut deleted: " & DocumentJobsTry.GridItems(explorer))
+    End Sub
+End Module
+
+''' <summary>Floor plan deleted, found in the recycle bin's folder of today and restored from the recycle bin tab.</summary>
+Public Module RestoreDocumentTry
+    Public Sub Run(explorer As Form)
+        DocumentJobsTry.SelectDocument(explorer, "Floor plan", ShortcutTry.OfficeLease)
+        DocumentJobsTry.Click(explorer, "DeleteButtonItem")
+        ShortcutTry.Answer("Yes")
+        DocumentJobsTry.WaitForText(Function() DocumentJobsTry.GridItems(explorer), "Lease agreement, Draft lease amendment")
+        DocumentJobsTry.SelectDocument(explorer, "Floor plan", "Recycle bin", "Today")
+        Console.WriteLine("recycle bin: " & DocumentJobsTry.GridItems(explorer))
+        DocumentJobsTry.Click(explorer, "RestoreButtonItem")
+        Threading.Thread.Sleep(2000)
+        ' Where no window is active the client tells of the restore in a message box.
+        Dim notice = Application.OpenForms.Cast(Of Form)().ToList().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm" AndAlso f.Visible)
+        If notice IsNot Nothing Then ShortcutTry.Answer("OK")
+        DocumentJobsTry.SelectNode(explorer, ShortcutTry.OfficeLease)
+        Console.WriteLine("restored: " & DocumentJobsTry.WaitForText(Function() DocumentJobsTry.GridItems(explorer), "Floor plan"))
+    End Sub
+End Module
+
+''' <summary>The add-to-favourites key on the document Lease agreement selected in the grid.</summary>
+Public Module AddToFavouritesTry
+    Public Sub Run(explorer As Form)
+        DocumentJobsTry.SelectDocument(explorer, "Lease agreement", ShortcutTry.OfficeLease)
+        Dim result = OnUi(explorer, Function() explorer.GetType().GetMethod("HotKeyDown_AddFafouriteExecute", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(explorer, Nothing))
+        Console.WriteLine("added to favourites: " & result.ToString())
+    End Sub
+End Module
