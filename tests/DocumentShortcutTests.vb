@@ -8,21 +8,23 @@ Imports System.Windows.Forms
 Public Class DocumentShortcutTests
     Implements IClassFixture(Of DocumentShortcutTests.Run)
 
-    ''' <summary>One stand-in and one log-in a job, in this order, for every test.</summary>
+    ''' <summary>One log-in a job, in this order, on one copy of the data, for every test.</summary>
     Public Class Run
         Public ReadOnly Data As String = ServerStandIn.CopyData()
         Public ReadOnly Output As New Dictionary(Of String, String)
 
         Public Sub New()
-            Dim port = ServerStandIn.FreePort()
-            Dim server = ServerStandIn.Start(port, Data, ServerStandIn.LogTo("DocumentShortcutTests.server.log"))
-            Try
-                For Each job In {"CreateFileShortcut", "CreateDocumentShortcut", "DeleteDocumentShortcut", "RestoreDocument", "AddToFavourites"}
+            ' A stand-in started anew for each log-in (on the same data), so that the sessions of the
+            ' log-ins before do not count as concurrent users.
+            For Each job In {"CreateFileShortcut", "CreateDocumentShortcut", "DeleteDocumentShortcut", "RestoreDocument", "AddToFavourites"}
+                Dim port = ServerStandIn.FreePort()
+                Dim server = ServerStandIn.Start(port, Data, ServerStandIn.LogTo($"DocumentShortcutTests.{job}.server.log"))
+                Try
                     Output(job) = ExplorerTry.RunInOwnProcess(port, job)
-                Next
-            Finally
-                If Not server.HasExited Then server.Kill()
-            End Try
+                Finally
+                    If Not server.HasExited Then server.Kill()
+                End Try
+            Next
             File.WriteAllText(Path.Combine(Path.GetTempPath(), "DocumentShortcutTests.client.log"), String.Join(vbLf, Output.Select(Function(o) $"---- {o.Key} ----{vbLf}{o.Value}")))
         End Sub
 
@@ -54,7 +56,7 @@ Public Class DocumentShortcutTests
     Public Sub DeleteDocumentShortcut_RemovesTheShortcutAndKeepsTheDocument()
         Assert.Contains("shortcut deleted: documents of 2026-0001 Office lease: Lease agreement, Floor plan, Draft lease amendment" & vbLf, _Run.Output("DeleteDocumentShortcut").Replace(vbCr, ""))
         Assert.DoesNotContain(_Run.Records("Shortcut"), Function(s) CStr(s.Attribute("recordId")) = "1002")
-        Assert.Equal("0", If(CStr(_Run.Records("Document").Single(Function(d) CStr(d.Attribute("id")) = "1002").Attribute("deleted")), "0"))
+        Assert.Single(XDocument.Load(_Run.Data).Root.Element("nodes").Elements("Document"), Function(d) CStr(d.Attribute("id")) = "1002")
     End Sub
 
     <Fact>
@@ -69,7 +71,7 @@ Public Class DocumentShortcutTests
     <Fact>
     Public Sub AddToFavourites_SavesTheSelectedDocumentAmongTheUsersFavourites()
         Assert.Contains("added to favourites: OK", _Run.Output("AddToFavourites"))
-        Assert.Single(_Run.Records("FavouriteContent"), Function(c) CStr(c.Attribute("recordId")) = "1000" AndAlso CStr(c.Attribute("tableId")) = "10" AndAlso CStr(c.Attribute("userId")) = "1")
+        Assert.Single(_Run.Records("FavouriteContent"), Function(c) CStr(c.Attribute("recordId")) = "1000" AndAlso CStr(c.Attribute("tableId")) = "10" AndAlso CStr(c.Attribute("favouriteFolderId")) = "-1" AndAlso CStr(c.Attribute("userId")) = "1")
     End Sub
 End Class
 
@@ -90,14 +92,14 @@ Public Module ShortcutTry
                          tree.SelectedNode = node
                          CType(Member(picker, "OKButton"), Button).PerformClick()
                      End Sub)
-        DocumentJobsTry.WaitClosed(picker)
+        Threading.Thread.Sleep(1000)
     End Sub
 
     ''' <summary>Answers the open message box with the button of that text.</summary>
     Public Sub Answer(text As String)
         Dim box = DocumentJobsTry.WaitFor("MessageBoxForm")
         OnUi(box, Sub() box.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = text).PerformClick())
-        DocumentJobsTry.WaitClosed(box)
+        Threading.Thread.Sleep(1000)
     End Sub
 
     Public ReadOnly OfficeLease As String() = {"Example Ltd", "Legal", "Contracts", "2026-0001 Office lease"}

@@ -116,8 +116,9 @@ Partial Public Class JobHandler
                 Select(Function(d)
                            Dim item As XElement = HierarchyItem(d.Item1)
                            item.SetAttributeValue("deleted", 1)
-                           item.SetAttributeValue("deletedDate", CStr(d.Item2.Attribute("deletedDate")))
-                           item.SetAttributeValue("deletedById", CStr(d.Item2.Attribute("deletedById")))
+                           For Each name As String In {"deletedDate", "deletedById", "deletedRefNodeId", "deletedRefNodeType"}
+                               item.SetAttributeValue(name, CStr(d.Item2.Attribute(name)))
+                           Next
                            Return item
                        End Function).ToList()
         End If

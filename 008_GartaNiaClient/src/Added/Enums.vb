@@ -8,6 +8,7 @@ Namespace UserInterface.Forms
         Unknown
         NotDefined
         OrganisationTab
+        StartUpTabItem = OrganisationTab ' another name of OrganisationTab (the tab of the organisation's tree and start page)
         OUTabItem
         AddressBookRibbonTabItem
         JournalRibbonTabItem
@@ -21,7 +22,6 @@ Namespace UserInterface.Forms
         SigningTabItem
         OneDriveTabItem
         DigitalPostTabItem
-        StartUpTabItem
         FieldDesignRibbonTabItem
         FormDesignRibbonTabItem
     End Enum

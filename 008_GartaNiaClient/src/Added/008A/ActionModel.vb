@@ -229,7 +229,8 @@ Namespace ActionModel
 
         ''' <summary>
         ''' SERVER_FEVOUIRITE_ADD_CONTENT adds the item Id/Type to the user's favourites (their root),
-        ''' SERVER_FEVOUIRITE_ADD_MULTI each item selected in the explorer; ADD_FOLDER_FAVOURITE makes
+        ''' SERVER_FEVOUIRITE_ADD_MULTI (or a job started from the explorer's list) each item selected
+        ''' in the explorer; ADD_FOLDER_FAVOURITE makes
         ''' a favourite folder of the user with the name the user gives (none given, nothing is
         ''' made). OK when saved; the id of the last saved in ActionId.
         ''' </summary>
@@ -239,7 +240,8 @@ Namespace ActionModel
                 Case Fundamentals.Enums.Job.SERVER_FEVOUIRITE_ADD_CONTENT, Fundamentals.Enums.Job.SERVER_FEVOUIRITE_ADD_MULTI
                     Dim ouExplorer As UserInterface.OU.OUTreeExplorer = TryCast(Explorer, UserInterface.OU.OUTreeExplorer)
                     Dim items As IEnumerable(Of KeyValuePair(Of Integer, Fundamentals.Enums.NodeType)) = {New KeyValuePair(Of Integer, Fundamentals.Enums.NodeType)(Id, Type)}
-                    If Job = Fundamentals.Enums.Job.SERVER_FEVOUIRITE_ADD_MULTI AndAlso ouExplorer IsNot Nothing Then
+                    ' From the explorer's list the action carries what its selected items share (no Id): the items are its selection.
+                    If (Job = Fundamentals.Enums.Job.SERVER_FEVOUIRITE_ADD_MULTI OrElse Id = 0) AndAlso ouExplorer IsNot Nothing Then
                         items = ouExplorer.SelectedItems.Select(Function(item) New KeyValuePair(Of Integer, Fundamentals.Enums.NodeType)(item.Id, item.Type)).ToList()
                     End If
                     For Each item In items.Where(Function(i) CheckType(i.Value))
