@@ -67,6 +67,27 @@ Public Class AddressBookTests
         Assert.DoesNotContain(Records(data, "GroupMember"), Function(m) CStr(m.Attribute("groupId")) = CStr(group.Attribute("groupId")))
     End Sub
 
+    ''' <summary>A group attached under a local group and detached again, shown, and deleted from the ribbon.</summary>
+    <Fact>
+    Public Sub AddressBook_AttachesDetachesAndDeletesAGroup()
+        ' The address book editor may create and delete groups in this test's own copy of the data.
+        Dim data = ServerStandIn.CopyData()
+        Dim document = XDocument.Load(data)
+        document.Root.Element("records").Elements("OrganizationalRole").Single(Function(r) CStr(r.Attribute("roleId")) = "3").Element("functions").Add(
+            New XElement("OrganizationalFunction", New XAttribute("functionId", CInt(Fundamentals.Enums.Function.AB_Group_Create))),
+            New XElement("OrganizationalFunction", New XAttribute("functionId", CInt(Fundamentals.Enums.Function.AB_Group_Delete))))
+        document.Save(data)
+        Dim output = Run("AddressBookGroupTree", data)
+        Assert.Contains("groups offered: Domain Users, Archive" & vbLf, output)
+        Assert.Contains("under Reception: Archive" & vbLf, output)
+        Assert.Contains("groups of LocalGroup: Reception, Archive" & vbLf, output)
+        Assert.Contains("group properties: @General_Group: Reception  Demo User", output)
+        Assert.Contains("delete enabled: True" & vbLf, output)
+        Assert.Contains("after group delete: Reception" & vbLf, output)
+        Assert.DoesNotContain(Records(data, "Group"), Function(g) CStr(g.Attribute("name")) = "Archive")
+        Assert.Empty(Records(data, "GroupRelation"))
+    End Sub
+
     ''' <summary>A letter mailing list created (first under a name in use) and deleted; an entry of a list deleted.</summary>
     <Fact>
     Public Sub AddressBook_CreatesAndDeletesLetterMailingListsAndTheirEntries()
@@ -277,6 +298,35 @@ Public Module AddressBookGroupsTry
         explorer.BeginInvoke(New MethodInvoker(Sub() CType(AddressBookTry.Member(explorer, "ABUserOpenVCardButtonItem"), DevComponents.DotNetBar.ButtonItem).RaiseClick()))
         AddressBookTry.CloseMessage(explorer)
         Console.WriteLine("user vCard: " & String.Join(" ", File.ReadAllLines(Path.Combine(Path.GetTempPath(), "Demo User.vcf"))))
+    End Sub
+End Module
+
+''' <summary>Attaches a new group under Reception from the ribbon, detaches it, shows Reception's properties, deletes the new group.</summary>
+Public Module AddressBookGroupTreeTry
+    Public Sub Run(explorer As Form)
+        AddressBookTry.Open(explorer)
+        AddressBookTry.SelectRoot(explorer, "LocalGroup")
+        AddressBookTry.AskName(explorer, "ABCreateGroupButtonItem", "Archive")
+        Dim reception = AddressBookTry.SelectGroup(explorer, "LocalGroup", "Reception")
+        AddressBookTry.OnUi(explorer, Sub() AddressBookTry.Tree(explorer).Focus())
+        AddressBookTry.Pick(explorer, AddressBookTry.OpenWindow(explorer, "ABAttachGroupButtonItem", "ContactPickerDialog"), "Archive", "groups offered")
+        reception = AddressBookTry.SelectGroup(explorer, "LocalGroup", "Reception")
+        AddressBookTry.OnUi(explorer, Sub()
+                                          reception.Expand()
+                                          Console.WriteLine("under Reception: " & String.Join(", ", reception.Nodes.Cast(Of DevComponents.AdvTree.Node)().Select(Function(n) n.Text)))
+                                          AddressBookTry.Tree(explorer).SelectedNode = reception.Nodes.Cast(Of DevComponents.AdvTree.Node)().First(Function(n) n.Text = "Archive")
+                                          AddressBookTry.Tree(explorer).Focus()
+                                      End Sub)
+        AddressBookTry.Click(explorer, "ABDetachGroupButtonItem")
+        AddressBookTry.SelectGroup(explorer, "LocalGroup", "Reception")
+        AddressBookTry.OnUi(explorer, Sub() AddressBookTry.Tree(explorer).Focus())
+        explorer.BeginInvoke(New MethodInvoker(Sub() CType(AddressBookTry.Member(explorer, "ABPropertiesButtonItem"), DevComponents.DotNetBar.ButtonItem).RaiseClick()))
+        Console.WriteLine("group properties: " & AddressBookTry.CloseMessage(explorer).Replace(vbCrLf, " ").Replace(vbLf, " "))
+        AddressBookTry.SelectGroup(explorer, "LocalGroup", "Archive")
+        AddressBookTry.OnUi(explorer, Sub() AddressBookTry.Tree(explorer).Focus())
+        Console.WriteLine("delete enabled: " & AddressBookTry.OnUi(explorer, Function() CType(AddressBookTry.Member(explorer, "ABDeleteButtonItem"), DevComponents.DotNetBar.ButtonItem).Enabled))
+        AddressBookTry.Click(explorer, "ABDeleteButtonItem")
+        AddressBookTry.OnUi(explorer, Sub() Console.WriteLine("after group delete: " & String.Join(", ", AddressBookTry.Tree(explorer).Nodes.Cast(Of DevComponents.AdvTree.Node)().First(Function(n) AddressBookTry.Tree(explorer).GetTypeNode(n).ToString() = "LocalGroup").Nodes.Cast(Of DevComponents.AdvTree.Node)().Select(Function(n) n.Text))))
     End Sub
 End Module
 

@@ -2,7 +2,7 @@
 ' the address book tree and their contacts (Company and Person records, kept in the element form the
 ' client's Contact.ToXml writes), a contact saved, deleted, disabled or enabled, a person attached to a
 ' company (and made its primary person) or detached from it; the user groups of the tree (Group records,
-' members as GroupMember records) with their users; the letter mailing lists of the user and their
+' members as GroupMember records, a group under another as a GroupRelation record) with their users; the letter mailing lists of the user and their
 ' entries. Each answers from the data file in the form 009's WebService provider parses.
 Partial Public Class JobHandler
 
@@ -148,6 +148,22 @@ Partial Public Class JobHandler
                 _Data.Records("Group").Where(Function(g) CStr(g.Attribute("groupId")) = id).
                     Concat(_Data.Records("GroupMember").Where(Function(m) CStr(m.Attribute("groupId")) = id)).
                     Concat(_Data.Records("GroupRelation").Where(Function(r) CStr(r.Attribute("parentId")) = id OrElse CStr(r.Attribute("childId")) = id)).ToList().ForEach(Sub(r) r.Remove())
+                _Data.Save()
+                Return String.Empty
+
+            Case "Group_Model_LoadAll"
+                Return ListAnswer(_Data.Records("Group"))
+            Case "Group_InUse"
+                ' In use (UseStatus 1) while it has members or groups under it.
+                Return If(_Data.Records("GroupMember").Any(Function(m) CStr(m.Attribute("groupId")) = P_(p, "groupId")) OrElse
+                          _Data.Records("GroupRelation").Any(Function(r) CStr(r.Attribute("parentId")) = P_(p, "groupId")), "1", "0")
+            Case "Group_InsertRelation"
+                If Not _Data.Records("GroupRelation").Any(Function(r) CStr(r.Attribute("parentId")) = P_(p, "parentId") AndAlso CStr(r.Attribute("childId")) = P_(p, "childId")) Then
+                    _Data.AddRecord(New XElement("GroupRelation", New XAttribute("parentId", P_(p, "parentId")), New XAttribute("childId", P_(p, "childId"))))
+                End If
+                Return String.Empty
+            Case "Group_DeleteRelation"
+                _Data.Records("GroupRelation").Where(Function(r) CStr(r.Attribute("parentId")) = P_(p, "parentId") AndAlso CStr(r.Attribute("childId")) = P_(p, "childId")).ToList().ForEach(Sub(r) r.Remove())
                 _Data.Save()
                 Return String.Empty
 

@@ -216,6 +216,7 @@ Partial Public Class JobHandler
                  "Address_Model_LoadByParent", "Phone_Model_LoadByParent", "EmailAddress_Model_LoadByParent",
                  "AttachPersonToCompany", "DeleteCompanyPersonRelation", "EnablePrimaryContact", "DisablePrimaryContact",
                  "Group_Model_LoadById", "User_LoadUsersByGroupId", "User_LoadByGroupId", "Group_CheckName", "Group_Save", "Group_AddUser", "Group_RemoveUser", "Group_Delete",
+                 "Group_Model_LoadAll", "Group_InUse", "Group_InsertRelation", "Group_DeleteRelation",
                  "LetterMailingList_LoadByUserId", "LetterMailingList_LoadById", "LetterMailingList_CheckName", "LetterMailingList_InUse", "LetterMailingList_Save", "LetterMailingList_Delete",
                  "LoadLetterMailingListEntryByLetterMailingListId", "LoadLetterMailingListEntryById", "DeleteLetterMailingListEntry"
                 Return RunAddressBookJob(name, p, caller)

@@ -246,7 +246,6 @@ Namespace Fundamentals.Enums
         AddressBookContact = 206
         GroupMember = 207
         Varsets = 208
-        AddressbookGroup = 209
         TemplateFolder = 210
         MetaFormView = 211
         FieldSuperGridRow = 212
@@ -415,6 +414,7 @@ Namespace Fundamentals.Enums
         FileMenuNode = 375
         GeneralNotificationType = 376
         GlobalMenuNode = 377
+        AddressbookGroup = 378 ' another name of Group
         Group = 378
         IconRecord = 379
         Item = 380

@@ -371,7 +371,7 @@ Namespace UserInterface.Contact
                 Case UI.GartaniaTreeView.ContactTypeTreeView.CurrentTypeNode.AllUsers
                     ShowItems(Fundamentals.Model.Users.User.LoadAll(provider).Select(Function(u) CObj(New UserAndGroupItem(u))).
                               Concat(Fundamentals.Model.Users.Group.LoadAll(provider).Select(Function(g) CObj(New UserAndGroupItem(g)))))
-                Case UI.GartaniaTreeView.ContactTypeTreeView.CurrentTypeNode.Groups, UI.GartaniaTreeView.ContactTypeTreeView.CurrentTypeNode.UserGroup,
+                Case UI.GartaniaTreeView.ContactTypeTreeView.CurrentTypeNode.Groups, UI.GartaniaTreeView.ContactTypeTreeView.CurrentTypeNode.Users,
                      UI.GartaniaTreeView.ContactTypeTreeView.CurrentTypeNode.LocalGroup, UI.GartaniaTreeView.ContactTypeTreeView.CurrentTypeNode.ADGroup,
                      UI.GartaniaTreeView.ContactTypeTreeView.CurrentTypeNode.EntraIdGroup
                     Dim rows As New List(Of Object)

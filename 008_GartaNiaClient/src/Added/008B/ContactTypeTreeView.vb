@@ -157,7 +157,7 @@ Namespace UI.GartaniaTreeView
             If TypeOf model Is Fundamentals.Model.Nodes.LetterMailingListNode Then Return CurrentTypeNode.LetterMailingList
             If TypeOf model Is Fundamentals.Model.Nodes.LetterMailingListEntryNode Then Return CurrentTypeNode.LetterMailingListEntry
             If TypeOf model Is Fundamentals.Model.Nodes.SearchCriteriaNode Then Return CurrentTypeNode.SearchCriteria
-            If TypeOf model Is Fundamentals.Model.Nodes.GroupNode Then Return CurrentTypeNode.UserGroup
+            If TypeOf model Is Fundamentals.Model.Nodes.GroupNode Then Return CurrentTypeNode.Users
             Return CurrentTypeNode.None
         End Function
 

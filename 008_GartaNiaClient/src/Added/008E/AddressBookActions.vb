@@ -16,6 +16,17 @@ Namespace UserInterface.Contact
             AddFields(New System.Windows.Forms.Label() With {.Dock = DockStyle.Top, .Text = Client.Label.GetLabel("@General_Name")}, _NameBox)
         End Sub
 
+        ''' <summary>
+        ''' The name typed that isFree accepts, or Nothing when the user cancelled or typed none, or
+        ''' typed one in use (told with the client's message).
+        ''' </summary>
+        Public Shared Function AskFreeName(owner As IWin32Window, title As String, name As String, isFree As Func(Of String, Boolean)) As String
+            Dim typed As String = Ask(owner, title, name)
+            If typed Is Nothing OrElse isFree(typed) Then Return typed
+            Common.MyApplication.MsgBox(Client.Label.GetLabel("@General_AnItemWithThatNameAlreadyExist"), MsgBoxStyle.Exclamation)
+            Return Nothing
+        End Function
+
         ''' <summary>The name typed (trimmed), or Nothing when the user cancelled or typed none.</summary>
         Public Shared Function Ask(owner As IWin32Window, title As String, name As String) As String
             Using dialog As New NameDialog(title, name)
@@ -32,7 +43,8 @@ Namespace ActionModel
         ''' The user group jobs of the address book: a local group created under the selected group
         ''' or groups root (the name asked, a name in use refused with the client's message), a user
         ''' added to the group Id, the users selected in the explorer removed from the group ParentId,
-        ''' the vCard of the user Id opened.
+        ''' the vCard of the user Id opened; the group Id shown (its properties), deleted, a group chosen
+        ''' attached under it, or it detached from the group ParentId. The tree's groups load again after.
         ''' </summary>
         Protected Overrides Function ExecuteJob() As DialogResult
             Dim provider As Fundamentals.Model.Provider = Common.MyApplication.Provider
@@ -41,16 +53,12 @@ Namespace ActionModel
             Dim contactExplorer As UserInterface.Contact.ContactGroupExplorer = TryCast(Explorer, UserInterface.Contact.ContactGroupExplorer)
             Select Case Job
                 Case Fundamentals.Enums.Job.GROUP_CREATE
-                    Dim name As String = UserInterface.Contact.NameDialog.Ask(TryCast(Owner, Form), Client.Label.GetLabel("@Generla_CreateLocalGroup"), String.Empty)
+                    Dim name As String = UserInterface.Contact.NameDialog.AskFreeName(TryCast(Owner, Form), Client.Label.GetLabel("@Generla_CreateLocalGroup"), String.Empty, Function(n) Fundamentals.Model.Users.Group.CheckName(provider, 0, n))
                     If name Is Nothing Then Return DialogResult.Cancel
-                    If Not Fundamentals.Model.Users.Group.CheckName(provider, 0, name) Then
-                        Common.MyApplication.MsgBox(Client.Label.GetLabel("@General_AnItemWithThatNameAlreadyExist"), MsgBoxStyle.Exclamation)
-                        Return DialogResult.Cancel
-                    End If
                     Dim group As Fundamentals.Model.Users.Group = Fundamentals.Model.Users.Group.CreateEmptyGroup(provider)
                     group.Name = name
                     group.GroupType = Fundamentals.Model.Users.Group.GroupTypes.Local
-                    If group.Save(If(Type = Fundamentals.Enums.NodeType.UserGroupNode, Id, -1)) = -1 Then Return DialogResult.Cancel
+                    If group.Save(If(Type = Fundamentals.Enums.NodeType.Group, Id, -1)) = -1 Then Return DialogResult.Cancel
                     ActionId = group.GroupId
                     If contactTree IsNot Nothing AndAlso contactTree.SelectedNode IsNot Nothing Then
                         contactTree.LoadChildNodes(contactTree.SelectedNode)
@@ -75,12 +83,44 @@ Namespace ActionModel
                     If user Is Nothing Then Return DialogResult.Cancel
                     ContactAction.OpenVCard(user.DisplayName, New Fundamentals.Model.Users.VCard(user).ToString())
                     Return DialogResult.OK
+                Case Fundamentals.Enums.Job.VarSetEdit
+                    UserInterface.Forms.LogHelper.ShowGroupInfo(Fundamentals.Model.Users.Group.LoadById(provider, Id), True, TryCast(Owner, IWin32Window))
+                    Return DialogResult.OK
+                Case Fundamentals.Enums.Job.DeleteGroup
+                    Fundamentals.Model.Users.Group.Delete(provider, Id)
+                    ReloadGroups(contactTree)
+                    Return DialogResult.OK
+                Case Fundamentals.Enums.Job.AttachUserGroup
+                    ' A group not yet under the group Id (nor the group itself) chosen from all groups.
+                    Dim children As List(Of Integer) = If(contactTree?.SelectedNode Is Nothing, New List(Of Integer), contactTree.SelectedNode.Nodes.Cast(Of DevComponents.AdvTree.Node)().Select(Function(n) TryCast(n.Tag, Fundamentals.Model.Nodes.NodeBase)).Where(Function(n) n IsNot Nothing).Select(Function(n) n.Id).ToList())
+                    Dim groups As List(Of Fundamentals.Model.Part.GroupPart) = Fundamentals.Model.Users.Group.LoadAll(provider).Where(Function(g) g.GroupId <> Id AndAlso Not children.Contains(g.GroupId)).Select(AddressOf Fundamentals.Model.Users.Group.GroupToGroupPart).ToList()
+                    Using picker As New UserInterface.Contact.ContactPickerDialog(Name, groups)
+                        If picker.ShowDialog(TryCast(Owner, Form)) <> DialogResult.OK Then Return DialogResult.Cancel
+                        Fundamentals.Model.Users.Group.InsertRelation(provider, Id, DirectCast(picker.SelectedItem, Fundamentals.Model.Part.GroupPart).PartRecordId)
+                    End Using
+                    ReloadGroups(contactTree)
+                    Return DialogResult.OK
+                Case Fundamentals.Enums.Job.DetachUserGroup
+                    Fundamentals.Model.Users.Group.DeleteRelation(provider, ParentId, Id)
+                    ReloadGroups(contactTree)
+                    Return DialogResult.OK
                 Case Else
                     Return DialogResult.Cancel
             End Select
             If contactExplorer IsNot Nothing Then contactExplorer.RefreshGrid(False, contactExplorer.CurrentChar)
             Return DialogResult.OK
         End Function
+
+        ''' <summary>The groups of the tree's root that holds the selected node load again.</summary>
+        Private Shared Sub ReloadGroups(contactTree As UI.GartaniaTreeView.ContactTypeTreeView)
+            If contactTree Is Nothing OrElse contactTree.SelectedNode Is Nothing Then Return
+            Dim root As DevComponents.AdvTree.Node = contactTree.SelectedNode
+            While root.Parent IsNot Nothing
+                root = root.Parent
+            End While
+            contactTree.LoadChildNodes(root)
+            root.Expand()
+        End Sub
     End Class
 
     Partial Public Class LetterMailingListAction
@@ -97,12 +137,8 @@ Namespace ActionModel
                 Case Fundamentals.Enums.Job.CreateLetterMailingList, Fundamentals.Enums.Job.EditLetterMailingList
                     list = If(Job = Fundamentals.Enums.Job.CreateLetterMailingList, Fundamentals.Model.LetterMailing.LetterMailingList.Create(provider), Fundamentals.Model.LetterMailing.LetterMailingList.LoadById(provider, Id))
                     If list Is Nothing Then Return DialogResult.Cancel
-                    Dim name As String = UserInterface.Contact.NameDialog.Ask(TryCast(Owner, Form), Client.Label.GetLabel("@Addressbook_LetterMailingLists"), list.Name)
+                    Dim name As String = UserInterface.Contact.NameDialog.AskFreeName(TryCast(Owner, Form), Client.Label.GetLabel("@Addressbook_LetterMailingLists"), list.Name, Function(n) Fundamentals.Model.LetterMailing.LetterMailingList.CheckName(provider, list.LetterMailingListId, n))
                     If name Is Nothing Then Return DialogResult.Cancel
-                    If Not Fundamentals.Model.LetterMailing.LetterMailingList.CheckName(provider, list.LetterMailingListId, name) Then
-                        Common.MyApplication.MsgBox(Client.Label.GetLabel("@General_AnItemWithThatNameAlreadyExist"), MsgBoxStyle.Exclamation)
-                        Return DialogResult.Cancel
-                    End If
                     list.Name = name
                     If list.LetterMailingListId = 0 Then list.CreatedBy = provider.CurrentUser.UserId
                     ActionId = list.Save()
