@@ -88,6 +88,19 @@ Public Class AddressBookTests
         Assert.Empty(Records(data, "GroupRelation"))
     End Sub
 
+    ''' <summary>A (disabled) user of a group hidden with the ribbon's hide button.</summary>
+    <Fact>
+    Public Sub AddressBook_HidesAUser()
+        ' Only disabled users may be hidden: in this test's own copy of the data the former employee is, a member of Reception.
+        Dim data = ServerStandIn.CopyData()
+        Dim document = XDocument.Load(data)
+        document.Descendants("User").Single(Function(u) CStr(u.Attribute("account")) = "former").SetAttributeValue("disabled", "1")
+        document.Root.Element("records").Add(New XElement("GroupMember", New XAttribute("groupId", "1"), New XAttribute("userId", "4")))
+        document.Save(data)
+        Assert.Contains("hide enabled: True", Run("AddressBookHideUser", data))
+        Assert.Equal("1", CStr(XDocument.Load(data).Descendants("User").Single(Function(u) CStr(u.Attribute("account")) = "former").Attribute("hidden")))
+    End Sub
+
     ''' <summary>A letter mailing list created (first under a name in use) and deleted; an entry of a list deleted.</summary>
     <Fact>
     Public Sub AddressBook_CreatesAndDeletesLetterMailingListsAndTheirEntries()
@@ -327,6 +340,17 @@ Public Module AddressBookGroupTreeTry
         Console.WriteLine("delete enabled: " & AddressBookTry.OnUi(explorer, Function() CType(AddressBookTry.Member(explorer, "ABDeleteButtonItem"), DevComponents.DotNetBar.ButtonItem).Enabled))
         AddressBookTry.Click(explorer, "ABDeleteButtonItem")
         AddressBookTry.OnUi(explorer, Sub() Console.WriteLine("after group delete: " & String.Join(", ", AddressBookTry.Tree(explorer).Nodes.Cast(Of DevComponents.AdvTree.Node)().First(Function(n) AddressBookTry.Tree(explorer).GetTypeNode(n).ToString() = "LocalGroup").Nodes.Cast(Of DevComponents.AdvTree.Node)().Select(Function(n) n.Text))))
+    End Sub
+End Module
+
+''' <summary>Selects Former Employee among Reception's members and clicks the ribbon's hide button.</summary>
+Public Module AddressBookHideUserTry
+    Public Sub Run(explorer As Form)
+        AddressBookTry.Open(explorer)
+        AddressBookTry.SelectGroup(explorer, "LocalGroup", "Reception")
+        AddressBookTry.SelectRow(explorer, "Former Employee")
+        Console.WriteLine("hide enabled: " & AddressBookTry.OnUi(explorer, Function() CType(AddressBookTry.Member(explorer, "ABHideUserButtonItem"), DevComponents.DotNetBar.ButtonItem).Enabled))
+        AddressBookTry.Click(explorer, "ABHideUserButtonItem")
     End Sub
 End Module
 

@@ -43,8 +43,9 @@ Namespace ActionModel
         ''' The user group jobs of the address book: a local group created under the selected group
         ''' or groups root (the name asked, a name in use refused with the client's message), a user
         ''' added to the group Id, the users selected in the explorer removed from the group ParentId,
-        ''' the vCard of the user Id opened; the group Id shown (its properties), deleted, a group chosen
-        ''' attached under it, or it detached from the group ParentId. The tree's groups load again after.
+        ''' the vCard of the user Id opened, the users selected hidden or shown again; the group Id shown
+        ''' (its properties), deleted, a group chosen attached under it, or it detached from the group
+        ''' ParentId. The tree's groups load again after.
         ''' </summary>
         Protected Overrides Function ExecuteJob() As DialogResult
             Dim provider As Fundamentals.Model.Provider = Common.MyApplication.Provider
@@ -77,6 +78,15 @@ Namespace ActionModel
                     If contactExplorer Is Nothing Then Return DialogResult.Cancel
                     For Each user As UserInterface.Contact.UserAndGroupItem In contactExplorer.GetSelectedItems().OfType(Of UserInterface.Contact.UserAndGroupItem)().Where(Function(i) i.TableId = Fundamentals.Enums.TableId.User)
                         Fundamentals.Model.Users.Group.RemoveUser(provider, ParentId, user.Id)
+                    Next
+                Case Fundamentals.Enums.Job.ToggleViewUser
+                    ' The users selected in the explorer hidden, or shown again when hidden.
+                    If contactExplorer Is Nothing Then Return DialogResult.Cancel
+                    For Each item As UserInterface.Contact.UserAndGroupItem In contactExplorer.GetSelectedItems().OfType(Of UserInterface.Contact.UserAndGroupItem)().Where(Function(i) i.TableId = Fundamentals.Enums.TableId.User)
+                        Dim user As Fundamentals.Model.Users.User = Fundamentals.Model.Users.User.LoadById(provider, item.Id)
+                        If user Is Nothing Then Continue For
+                        user.Hidden = Not user.Hidden
+                        user.Save()
                     Next
                 Case Fundamentals.Enums.Job.LoadUserVcard
                     Dim user As Fundamentals.Model.Users.User = Fundamentals.Model.Users.User.LoadById(provider, Id)
