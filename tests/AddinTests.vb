@@ -24,6 +24,8 @@ Public Class AddinTests
     Private Const DnoLinkButtonId As String = "adxRibbonButton_5057be660024475abc1be7c178ff5596"
     Private Const LoadErrorButtonId As String = "adxRibbonButton_b99856473f2044dfba5092fba0ea9545"
     Private Const UrlToDocumentButtonId As String = "adxRibbonButton_73fe1b46304f43c9ad96668fd680abe2"
+    Private Const AttachDocumentButtonId As String = "adxRibbonButton_d5de50c1598e4871b7394c078bab3ec5"
+    Private Const AttachToAppointmentButtonId As String = "adxRibbonButton_83b0889c853343c2bccf5f7e6ff22e14"
     ' Word's finish-editing buttons (check-ins, "Undo Edit", "Properties") and distribution merge button.
     Private Const CheckInPublishedButtonId As String = "adxRibbonButton_3efc4899a0fa4d81a83b2b3a0db2953d"
     Private Const UndoEditButtonId As String = "adxRibbonButton_c72b7da3b8534cd8a564dfaff2fa6e9f"
@@ -34,7 +36,8 @@ Public Class AddinTests
     Private Const Account As String = "demo"
     Private Const Password As String = "Addin-Test-1"
 
-    Private ReadOnly _server As Process
+    Private _server As Process
+    Private ReadOnly _port As Integer
     Private ReadOnly _serverOutput As New Text.StringBuilder()
     Private ReadOnly _data As String
     Private ReadOnly _hostDir As String
@@ -44,6 +47,7 @@ Public Class AddinTests
 
     Public Sub New()
         Dim port = ServerStandIn.FreePort()
+        _port = port
         Dim root = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(GetType(AddinTests).Assembly.Location), "..", "..", ".."))
         Dim serverDir = ServerStandIn.Folder
         Dim serverExe = ServerStandIn.Exe
@@ -98,12 +102,16 @@ Public Class AddinTests
         store.Root.Descendants("UserPreferences").First().Parent.Add(preferences)
         store.Save(_data)
 
-        ' The stand-in reads a mail filed by a Windows (single sign-on) client from the path the client names.
-        _server = ServerStandIn.Start(port, _data, Sub(line)
-                                                       SyncLock _serverOutput
-                                                           _serverOutput.AppendLine(line)
-                                                       End SyncLock
-                                                   End Sub, ioMap:=True)
+        StartServer()
+    End Sub
+
+    ''' <summary>The stand-in on this test's data (it reads a mail filed by a Windows, single sign-on, client from the path the client names).</summary>
+    Private Sub StartServer()
+        _server = ServerStandIn.Start(_port, _data, Sub(line)
+                                                        SyncLock _serverOutput
+                                                            _serverOutput.AppendLine(line)
+                                                        End SyncLock
+                                                    End Sub, ioMap:=True)
     End Sub
 
     ''' <summary>A document of the tree checked out to demo (user 1), its copy at checkOutPath.</summary>
@@ -238,6 +246,25 @@ Public Class AddinTests
         Assert.Equal("0", CStr(data.Root.Element("nodes").Elements("Document").Single(Function(d) CStr(d.Attribute("id")) = "1000").Attribute("checkedoutto")))
     End Sub
 
+    ' A harmless mistake: Word edits demo's copy of "Lease agreement", which the add-in's list (the
+    ' tree's node) still holds as demo's, but the record says second has it checked out now. "Check
+    ' in published" closes the copy; the server refuses the check-in and the add-in shows why. No
+    ' version is added and second keeps the check-out.
+    <Fact>
+    Public Sub CheckingInADocumentTheOtherUserHasCheckedOutIsRefused()
+        Dim store = XDocument.Load(_data)
+        store.Root.Element("records").Elements("Document").Single(Function(d) CStr(d.Attribute("id")) = "1000").SetAttributeValue("checkOutToId", 2)
+        _server.Kill()
+        _server.WaitForExit()
+        store.Save(_data)
+        StartServer()
+        Dim output = RunHost("--word", "--open", _leaseAgreement, "--login", Account, Password, CheckInPublishedButtonId)
+        Assert.Contains("Dialog MessageBoxForm ""GartaNia"": The document 1000 is not checked out by the user.", output)
+        Dim data = XDocument.Load(_data)
+        Assert.Equal(2, data.Root.Element("records").Elements("DocumentVersion").Count(Function(v) CStr(v.Attribute("documentId")) = "1000"))
+        Assert.Equal("2", CStr(data.Root.Element("records").Elements("Document").Single(Function(d) CStr(d.Attribute("id")) = "1000").Attribute("checkOutToId")))
+    End Sub
+
     ' "Undo Edit" asks whether the changes are to be dropped (the host says yes): the document closes,
     ' its copy is deleted, the check-out ends and no version is added.
     <Fact>
@@ -259,9 +286,34 @@ Public Class AddinTests
         UseSingleSignOn()
         Dim output = RunHost("--pick", "Lease agreement", DnoLinkButtonId, UrlToDocumentButtonId)
         Assert.Contains("the host checked ""Lease agreement"" in the tree", output)
-        Assert.Contains("attachments: Offer.pdf, Lease agreement.dno;", output)
+        Assert.Matches("attachments: Offer\.pdf \(300 bytes\), Lease agreement\.dno \(\d+ bytes\);", output)
         Assert.Matches("its text ends: http://127\.0\.0\.1:\d+/\S*number=2026-0001-0001", output)
     End Sub
+
+    ' "Document" attaches the picked document to the mail: "Lease agreement", checked out to demo, goes
+    ' as the copy demo edits; a log entry says which version (the active 2.0) was sent.
+    <Fact>
+    Public Sub AttachingADocumentPutsItIntoTheMail()
+        UseSingleSignOn()
+        Dim output = RunHost("--pick", "Lease agreement", AttachDocumentButtonId)
+        Assert.Contains("attachments: Offer.pdf (300 bytes), Lease agreement.docx (" & New FileInfo(_leaseAgreement).Length & " bytes);", output)
+        Assert.Contains(LoadData().Root.Element("records").Elements("LogEntry"), Function(e) CStr(e.Attribute("recordId")) = "1000" AndAlso CStr(e.Attribute("entryData")).EndsWith("2.0"))
+    End Sub
+
+    ' The same on an appointment: its inspector's "Document" button attaches the document to it.
+    <Fact>
+    Public Sub AttachingADocumentToAnAppointment()
+        UseSingleSignOn()
+        Dim output = RunHost("--appointment", "--pick", "Lease agreement", AttachToAppointmentButtonId)
+        Assert.Contains("Appointment, attachments: Lease agreement.docx (" & New FileInfo(_leaseAgreement).Length & " bytes);", output)
+    End Sub
+
+    ''' <summary>The data file as the stand-in writes it (a log entry's data holds control characters).</summary>
+    Private Function LoadData() As XDocument
+        Using reader = Xml.XmlReader.Create(_data, New Xml.XmlReaderSettings With {.CheckCharacters = False})
+            Return XDocument.Load(reader)
+        End Using
+    End Function
 
     ' Save & send on the opened mail (the read-mode button): the add-in marks the mail and sends it, and
     ' files it through the save wizard once it reaches Sent Items.

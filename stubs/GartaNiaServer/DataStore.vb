@@ -25,7 +25,7 @@ Public Class DataStore
 
     Public Shared Function Load(ByVal fileName As String) As DataStore
         Dim result As New DataStore(fileName)
-        result._Document = XDocument.Load(fileName, LoadOptions.PreserveWhitespace)
+        result.Reload()
         Return result
     End Function
 
@@ -33,11 +33,16 @@ Public Class DataStore
     ''' Reads the file again, taking in what was changed in it by hand.
     ''' </summary>
     Public Sub Reload()
-        _Document = XDocument.Load(FileName, LoadOptions.PreserveWhitespace)
+        ' Values may hold the control characters the client's log entries are joined with.
+        Using reader As Xml.XmlReader = Xml.XmlReader.Create(FileName, New Xml.XmlReaderSettings() With {.CheckCharacters = False})
+            _Document = XDocument.Load(reader, LoadOptions.PreserveWhitespace)
+        End Using
     End Sub
 
     Public Sub Save()
-        _Document.Save(FileName, SaveOptions.DisableFormatting)
+        Using writer As Xml.XmlWriter = Xml.XmlWriter.Create(FileName, New Xml.XmlWriterSettings() With {.CheckCharacters = False})
+            _Document.Save(writer)
+        End Using
     End Sub
 
     Private Function Section(ByVal name As String) As XElement

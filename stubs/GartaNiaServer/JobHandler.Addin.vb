@@ -4,8 +4,8 @@
 ' the path of its copy on the client, to find which one Word or Excel is editing), a configuration
 ' of the server by its type, the automatic file creations of the integrations and the signers'
 ' role types (the signing pane). Its ribbon's document jobs: the usage it logs (most recently used),
-' a new check-out, whether a document was deleted, the document states and the form fields a
-' distribution merge offers (check-in, undo and number series: JobHandler.Documents.vb). All from the data file: what was stored is what is loaded.
+' a new check-out, whether a document was deleted, the document states, the form fields a
+' distribution merge offers and the documents of an id list that a mail gets attached (check-in, undo and number series: JobHandler.Documents.vb). All from the data file: what was stored is what is loaded.
 Partial Public Class JobHandler
 
     ''' <summary>
@@ -36,6 +36,9 @@ Partial Public Class JobHandler
                 Return ListAnswer(_Data.Records("DocumentStatus"))
             Case "MetaForm_LoadFieldsForDocumentDistribution"
                 Return ListAnswer(_Data.Records("Field"))
+            Case "GetDocumentListFromIdList"
+                ' The documents of a comma-separated id list (those attached to a mail), in its order.
+                Return ListAnswer(P_(p, "idList").Split(","c).Select(Function(id) _Data.FindRecord("Document", "id", id.Trim())).Where(Function(d) d IsNot Nothing))
         End Select
         Return Nothing
     End Function

@@ -251,9 +251,9 @@ Partial Public Class JobHandler
                  "Workflow_SaveRelatedObjectTypeIds", "WorkflowCopyPermissionAndTypes", "LoadPermissionByNodeIdAndType",
                  "GetAllWorkflowSystemEvents", "SaveWorkflowSystemEvent", "DeleteWorkflowSystemEvent", "MetaForm_FormLoadByType", "LoadAllWorkflowInstanceNodes", "GetWorkflowInstanceById", "SaveWorkflowInstance", "GetWorkflowSendEventList", "GetSendEventsByInstanceId", "AddEventToWorkflowSendEventQueue"
                 Return RunStudioJob(name, p, caller)
-            ' ---- the Office add-in's ribbon: usage logged, check-in and check-out, number series, states, merge fields (JobHandler.Addin.vb) ----
+            ' ---- the Office add-in's ribbon: usage logged, check-in and check-out, number series, states, merge fields, documents to attach (JobHandler.Addin.vb) ----
             Case "LogUsage", "MetaForm_LoadFieldsForDocumentDistribution",
-                 "GetIsDocumentDeleted", "LoadAllDocumentStatus", "SaveCheckOutInfo"
+                 "GetIsDocumentDeleted", "LoadAllDocumentStatus", "SaveCheckOutInfo", "GetDocumentListFromIdList"
                 Return RunAddinJob(name, p, caller)
 
             ' ---- what the user may do on a record (JobHandler.Permission.vb) ----
@@ -364,7 +364,10 @@ Partial Public Class JobHandler
     ''' The element an object's ToXmlString wrote: the first child of &lt;object&gt;, else the root.
     ''' </summary>
     Private Shared Function FirstObject(ByVal xml As String) As XElement
-        Dim root As XElement = XElement.Parse(xml)
+        Dim root As XElement
+        Using reader As System.Xml.XmlReader = System.Xml.XmlReader.Create(New StringReader(xml), New System.Xml.XmlReaderSettings() With {.CheckCharacters = False})
+            root = XElement.Load(reader)
+        End Using
         If root.Name.LocalName = "object" AndAlso root.Elements().Any() Then Return New XElement(root.Elements().First())
         Return root
     End Function

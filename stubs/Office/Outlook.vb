@@ -10,6 +10,7 @@ Namespace Microsoft.Office.Interop.Outlook
 
     Public Enum OlItemType
         olMailItem = 0
+        olAppointmentItem = 1
         olContactItem = 2
     End Enum
 
@@ -86,6 +87,7 @@ Namespace Microsoft.Office.Interop.Outlook
             Select Case ItemType
                 Case OlItemType.olMailItem : Return New MailItem(Me)
                 Case OlItemType.olContactItem : Return New ContactItem(Me)
+                Case OlItemType.olAppointmentItem : Return New AppointmentItem(Me)
                 Case Else : Throw New COMException("Item type " & CInt(ItemType) & " is not supported.")
             End Select
         End Function

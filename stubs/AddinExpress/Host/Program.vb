@@ -13,11 +13,12 @@
 ' The add-in's modal forms are answered by Dialogs (a person's answers; the login form with the
 ' account and password of --login).
 '
-'   xvfb-run -a mono AddinHost.exe [--word [--open file]] [--login account password] [--reply-to-file id] [--pick name] ["Save in GartaNia" ...]
+'   xvfb-run -a mono AddinHost.exe [--word|--excel [--open file [--read-only]]] [--login account password] [--reply-to-file id] [--no-attachment] [--appointment] [--pick name] ["Save in GartaNia" ...]
 Module Program
 
     Private ReadOnly ExplorerRibbonId As String = "Microsoft.Outlook.Explorer"
     Private ReadOnly ReadMailRibbonId As String = "Microsoft.Outlook.Mail.Read"
+    Private ReadOnly AppointmentRibbonId As String = "Microsoft.Outlook.Appointment"
 
     Function Main(ByVal args As String()) As Integer
         Dim login As Integer = Array.IndexOf(args, "--login")
@@ -32,13 +33,17 @@ Module Program
             Dialogs.Pick = args(pick + 1)
             args = args.Take(pick).Concat(args.Skip(pick + 2)).ToArray()
         End If
-        If args.Length > 0 AndAlso args(0) = "--word" Then Return RunWord(args.Skip(1).ToArray())
+        If args.Length > 0 AndAlso (args(0) = "--word" OrElse args(0) = "--excel") Then Return RunWord(args.Skip(1).ToArray(), args(0) = "--excel")
         Dim replyTo As Integer = Array.IndexOf(args, "--reply-to-file")
         Dim caseFileId As Integer = 0
         If replyTo >= 0 AndAlso replyTo + 1 < args.Length Then
             caseFileId = CInt(args(replyTo + 1))
             args = args.Take(replyTo).Concat(args.Skip(replyTo + 2)).ToArray()
         End If
+        ' --no-attachment: the e-mail carries none; --appointment: the clicks go to an appointment opened after it.
+        Dim withAttachment As Boolean = Not args.Contains("--no-attachment")
+        Dim withAppointment As Boolean = args.Contains("--appointment")
+        args = args.Where(Function(a) a <> "--no-attachment" AndAlso a <> "--appointment").ToArray()
         Dim outlookApp As New Outlook.ApplicationClass()
 
         ' The framework makes the module when Outlook loads the add-in by its ProgId.
@@ -66,12 +71,12 @@ Module Program
         IO.Directory.CreateDirectory(attachmentFolder)
         Dim offer As String = IO.Path.Combine(attachmentFolder, "Offer.pdf")
         IO.File.WriteAllBytes(offer, Enumerable.Range(0, 300).Select(Function(i) CByte(i Mod 256)).ToArray())
-        mail.Attachments.Add(offer)
+        If withAttachment Then mail.Attachments.Add(offer)
         mail.Save()
         Dim explorer As Outlook.Explorer = outlookApp.ActiveExplorer()
         explorer.Selection.Add(mail)
         If outlookEvents IsNot Nothing Then outlookEvents.RaiseExplorerSelectionChange(explorer)
-        Console.WriteLine("E-mail """ & mail.Subject & """ (attachment Offer.pdf" & If(caseFileId > 0, ", a reply to file " & caseFileId, "") & ") selected in the explorer")
+        Console.WriteLine("E-mail """ & mail.Subject & """ (" & If(withAttachment, "attachment Offer.pdf", "no attachment") & If(caseFileId > 0, ", a reply to file " & caseFileId, "") & ") selected in the explorer")
         Pump(addin)
         PrintButtons(addin, explorer)
 
@@ -83,6 +88,21 @@ Module Program
         Console.WriteLine("E-mail opened in an inspector")
         Pump(addin)
         PrintButtons(addin, inspector)
+        Dim item As Outlook.OutlookItemBase = mail
+        If withAppointment Then
+            ' An appointment opened in an inspector of its own, where the clicks go.
+            Dim appointment As Outlook.AppointmentItem = CType(outlookApp.CreateItem(Outlook.OlItemType.olAppointmentItem), Outlook.AppointmentItem)
+            appointment.Subject = "Viewing of the office lease"
+            appointment.Body = "The viewing of the head-office floor."
+            appointment.Display()
+            inspector = outlookApp.ActiveInspector()
+            If outlookEvents IsNot Nothing Then outlookEvents.RaiseInspectorActivate(inspector, "Calendar")
+            addin.LoadRibbon(AppointmentRibbonId)
+            Console.WriteLine("Appointment """ & appointment.Subject & """ opened in an inspector")
+            Pump(addin)
+            PrintButtons(addin, inspector)
+            item = appointment
+        End If
 
         ' The buttons named on the command line, clicked in the inspector (else in the explorer).
         For Each name As String In args
@@ -92,8 +112,8 @@ Module Program
             Dim clicked As Boolean = buttons.Any(Function(b) b.PerformClick(inspector) OrElse b.PerformClick(explorer))
             Console.WriteLine("Click """ & name & """: " & If(buttons.Count = 0, "no such button", If(clicked, "OnClick raised", "the button is hidden or disabled")))
             Pump(addin)
-            Console.WriteLine("E-mail " & If(mail.Sent, "sent", "not sent") & ", attachments: " & String.Join(", ", mail.Attachments.Cast(Of Outlook.Attachment)().Select(Function(a) a.FileName)) &
-                              "; its text ends: " & If(String.IsNullOrEmpty(mail.HTMLBody), mail.Body, mail.HTMLBody).Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries).LastOrDefault())
+            Console.WriteLine(If(item Is mail, "E-mail " & If(mail.Sent, "sent", "not sent"), "Appointment") & ", attachments: " & String.Join(", ", item.Attachments.Cast(Of Outlook.Attachment)().Select(Function(a) a.FileName & " (" & a.Size & " bytes)")) &
+                              "; its text ends: " & If(String.IsNullOrEmpty(item.HTMLBody), item.Body, item.HTMLBody).Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries).LastOrDefault())
             PrintButtons(addin, inspector)
         Next
 
@@ -117,27 +137,37 @@ Module Program
         Return 0
     End Function
 
-    ''' <summary>Word: a new document, the add-in's ribbon and the buttons named in args clicked, then the task panes shown.</summary>
-    Private Function RunWord(ByVal args As String()) As Integer
-        Dim wordApp As New Word.ApplicationClass()
+    ''' <summary>Word (or Excel): a new document, the add-in's ribbon and the buttons named in args clicked, then the task panes shown.</summary>
+    Private Function RunWord(ByVal args As String(), Optional ByVal excel As Boolean = False) As Integer
+        Dim wordApp As Word.ApplicationClass = Nothing
+        Dim excelApp As Excel.ApplicationClass = Nothing
         ' --open file: the document opened from that file (e.g. one checked out from GartaNia), else a new one.
+        ' --read-only: opened read-only (as GartaNia opens a document to read).
+        Dim readOnlyOpen As Object = args.Contains("--read-only")
+        args = args.Where(Function(a) a <> "--read-only").ToArray()
         Dim open As Integer = Array.IndexOf(args, "--open")
-        Dim document As Word.Document
-        If open >= 0 AndAlso open + 1 < args.Length Then
-            document = wordApp.Documents.Open(CObj(args(open + 1)))
-            args = args.Take(open).Concat(args.Skip(open + 2)).ToArray()
-            Console.WriteLine("Document " & document.FullName & " opened")
+        Dim file As String = If(open >= 0 AndAlso open + 1 < args.Length, args(open + 1), Nothing)
+        Dim document As Object
+        If excel Then
+            excelApp = New Excel.ApplicationClass()
+            document = If(file Is Nothing, excelApp.Workbooks.Add(), excelApp.Workbooks.Open(file, , readOnlyOpen))
         Else
-            document = wordApp.Documents.Add()
+            wordApp = New Word.ApplicationClass()
+            document = If(file Is Nothing, wordApp.Documents.Add(), wordApp.Documents.Open(CObj(file), , readOnlyOpen))
+        End If
+        If file IsNot Nothing Then
+            args = args.Take(open).Concat(args.Skip(open + 2)).ToArray()
+            Console.WriteLine("Document " & file & " opened" & If(CBool(readOnlyOpen), " read-only", ""))
         End If
         Dim addin As New GartaNia.Client.OutlookComAddIn.AddinModule()
         Console.WriteLine("Add-in: " & addin.AddinName & " (" & addin.Description & ")")
-        addin.Connect(wordApp, ADXOfficeHostApp.ohaWord)
+        If excel Then addin.Connect(excelApp, ADXOfficeHostApp.ohaExcel) Else addin.Connect(wordApp, ADXOfficeHostApp.ohaWord)
         Console.WriteLine("AddinInitialize raised; host type " & addin.HostType.ToString())
         Pump(addin)
         PrintState(addin)
-        Dim ribbonXml As String = addin.LoadRibbon("Microsoft.Word.Document")
-        Console.WriteLine("Ribbon Microsoft.Word.Document: " & If(ribbonXml Is Nothing, 0, ribbonXml.Length) & " characters of ribbon XML")
+        Dim ribbonId As String = If(excel, "Microsoft.Excel.Workbook", "Microsoft.Word.Document")
+        Dim ribbonXml As String = addin.LoadRibbon(ribbonId)
+        Console.WriteLine("Ribbon " & ribbonId & ": " & If(ribbonXml Is Nothing, 0, ribbonXml.Length) & " characters of ribbon XML")
         Pump(addin)
         PrintButtons(addin, document)
         For Each name As String In args
@@ -146,7 +176,7 @@ Module Program
             Dim clicked As Boolean = buttons.Any(Function(b) b.PerformClick(document))
             Console.WriteLine("Click """ & name & """: " & If(buttons.Count = 0, "no such button", If(clicked, "OnClick raised", "the button is hidden or disabled")))
             Pump(addin)
-            Console.WriteLine("Documents open in Word: " & wordApp.Documents.Count)
+            If excel Then Console.WriteLine("Workbooks open in Excel: " & excelApp.Workbooks.Count) Else Console.WriteLine("Documents open in Word: " & wordApp.Documents.Count)
             PrintButtons(addin, document)
         Next
         For Each manager As AddinExpress.WD.ADXWordTaskPanesManager In FindComponents(Of AddinExpress.WD.ADXWordTaskPanesManager)(addin)
