@@ -32,6 +32,9 @@ Public Class AddinTests
     Private Const CheckInDraftButtonId As String = "adxRibbonButton_73e75f84f9614b0fbc71e758a8e68484"
     Private Const CheckInDraftAndContinueButtonId As String = "adxRibbonButton_67955946c64645b09a1132c04ce3c53f"
     Private Const PropertiesButtonId As String = "adxRibbonButton_becfc09cc8fc43128e810ed6b7b84569"
+    Private Const PhraseLibraryOutlookButtonId As String = "adxRibbonButton_733591a7047643cd92fa8396f13f3bcd"
+    Private Const CheckInButtonId As String = "adxRibbonButton_becfc09cc8fc43128e810ed6b7b84462"
+    Private Const SaveAsPdfButtonId As String = "adxRibbonButton_960a2a1fc9ff49af97eb032a5b4e6fa0"
     Private Const DistributionMergeButtonId As String = "adxRibbonButton_62ebd4f9a54f4af49ab11f7d4324814b"
     Private Const Account As String = "demo"
     Private Const Password As String = "Addin-Test-1"
@@ -263,6 +266,40 @@ Public Class AddinTests
         Dim data = XDocument.Load(_data)
         Assert.Equal(2, data.Root.Element("records").Elements("DocumentVersion").Count(Function(v) CStr(v.Attribute("documentId")) = "1000"))
         Assert.Equal("2", CStr(data.Root.Element("records").Elements("Document").Single(Function(d) CStr(d.Attribute("id")) = "1000").Attribute("checkOutToId")))
+    End Sub
+
+    ' "Check in" (the interactive one) saves the copy and closes it in Word; the check-out stays for the
+    ' check-in dialog, which the add-in shows itself only for a document it saved from Word (the
+    ' client's own check-in takes a checked-out copy Word released): no version yet.
+    <Fact>
+    Public Sub CheckInClosesTheCopyAndKeepsTheCheckOut()
+        Dim output = RunHost("--word", "--open", _leaseAgreement, "--login", Account, Password, CheckInButtonId)
+        Assert.Contains("Click """ & CheckInButtonId & """: OnClick raised" & vbLf & "Documents open in Word: 0", output)
+        Dim data = XDocument.Load(_data)
+        Assert.Equal(2, data.Root.Element("records").Elements("DocumentVersion").Count(Function(v) CStr(v.Attribute("documentId")) = "1000"))
+        Assert.Equal("1", CStr(data.Root.Element("nodes").Elements("Document").Single(Function(d) CStr(d.Attribute("id")) = "1000").Attribute("checkedoutto")))
+        Assert.True(File.Exists(_leaseAgreement))
+    End Sub
+
+    ' Excel's Save as PDF (the host plays Excel with a new workbook): the add-in opens its dialog that
+    ' saves the workbook in GartaNia as a PDF (the host closes it).
+    <Fact>
+    Public Sub SaveAsPdfInExcelOpensTheSaveDialog()
+        UseSingleSignOn()
+        Dim output = RunHost("--excel", SaveAsPdfButtonId)
+        Assert.Contains("Dialog ImportOfficeDocument", output)
+        Assert.Contains("Click """ & SaveAsPdfButtonId & """: OnClick raised", output)
+    End Sub
+
+    ' Outlook's phrase library button on the opened mail shows the phrase library form in the mail's
+    ' window and hides itself.
+    <Fact>
+    Public Sub PhraseLibraryFormOpensInTheMail()
+        UseSingleSignOn()
+        Dim output = RunHost(PhraseLibraryOutlookButtonId)
+        Dim afterClick = output.Substring(output.IndexOf("Click """ & PhraseLibraryOutlookButtonId & """: OnClick raised"))
+        Assert.Contains("Outlook form GartaNia.Client.OutlookComAddIn.PhraseLibraryADXOlForm: shown", afterClick)
+        Assert.DoesNotContain("@PL_OpenPhraseLibrary", afterClick)
     End Sub
 
     ' "Undo Edit" asks whether the changes are to be dropped (the host says yes): the document closes,

@@ -763,6 +763,12 @@ Namespace DevComponents.DotNetBar
             Set(value As Control)
                 _control = value
                 View = Nothing
+                ' Where the item is shown already, the control shows in its place at once.
+                If Parent IsNot Nothing Then
+                    Parent.Refresh()
+                ElseIf TypeOf HostControl Is ItemControl Then
+                    DirectCast(HostControl, ItemControl).RecalcLayout()
+                End If
             End Set
         End Property
 

@@ -95,6 +95,15 @@ Namespace Microsoft.Office.Interop.Word
 
         Public ReadOnly Property LanguageSettings As LanguageSettings = New LanguageSettings
 
+        ''' <summary>Raised as a document is about to close (Word's application event).</summary>
+        Public Event DocumentBeforeClose(ByVal Doc As Document, ByRef Cancel As Boolean)
+
+        Friend Function RaiseDocumentBeforeClose(ByVal doc As Document) As Boolean
+            Dim cancel As Boolean = False
+            RaiseEvent DocumentBeforeClose(doc, cancel)
+            Return cancel
+        End Function
+
         Public Sub Quit(Optional ByRef SaveChanges As Object = Nothing, Optional ByRef OriginalFormat As Object = Nothing, Optional ByRef RouteDocument As Object = Nothing)
             For Each d In _Documents.ToList()
                 d.Close(SaveChanges)
@@ -325,6 +334,7 @@ Namespace Microsoft.Office.Interop.Word
         End Sub
 
         Public Sub Close(Optional ByRef SaveChanges As Object = Nothing, Optional ByRef OriginalFormat As Object = Nothing, Optional ByRef RouteDocument As Object = Nothing)
+            If App.RaiseDocumentBeforeClose(CType(Me, Document)) Then Return
             If OfficeArguments.IsGiven(SaveChanges) AndAlso CInt(SaveChanges) <> 0 AndAlso Not Me.Saved AndAlso Not String.IsNullOrEmpty(MyBase.Path) Then Save()
             App.Documents.Remove(CType(Me, Document))
         End Sub

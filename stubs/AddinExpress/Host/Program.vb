@@ -117,6 +117,14 @@ Module Program
             PrintButtons(addin, inspector)
         Next
 
+        ' The forms the add-in shows in Outlook's windows.
+        For Each manager As AddinExpress.OL.ADXOlFormsManager In FindComponents(Of AddinExpress.OL.ADXOlFormsManager)(addin)
+            For Each formItem As AddinExpress.OL.ADXOlFormsCollectionItem In manager.Items
+                Dim form As AddinExpress.OL.ADXOlForm = formItem.GetCurrentForm()
+                Console.WriteLine("Outlook form " & formItem.FormClassName & ": " & If(form IsNot Nothing AndAlso form.Visible, "shown", "not shown"))
+            Next
+        Next
+
         ' A new e-mail sent.
         Dim reply As Outlook.MailItem = CType(outlookApp.CreateItem(Outlook.OlItemType.olMailItem), Outlook.MailItem)
         reply.Subject = "RE: " & mail.Subject
@@ -162,6 +170,9 @@ Module Program
         Dim addin As New GartaNia.Client.OutlookComAddIn.AddinModule()
         Console.WriteLine("Add-in: " & addin.AddinName & " (" & addin.Description & ")")
         If excel Then addin.Connect(excelApp, ADXOfficeHostApp.ohaExcel) Else addin.Connect(wordApp, ADXOfficeHostApp.ohaWord)
+        ' Word's closing documents reach the add-in as its Word events' DocumentBeforeClose.
+        Dim wordEvents As ADXWordAppEvents = FindComponents(Of ADXWordAppEvents)(addin).FirstOrDefault()
+        If wordApp IsNot Nothing AndAlso wordEvents IsNot Nothing Then AddHandler wordApp.DocumentBeforeClose, Sub(doc As Word.Document, ByRef cancel As Boolean) wordEvents.RaiseDocumentBeforeClose(doc)
         Console.WriteLine("AddinInitialize raised; host type " & addin.HostType.ToString())
         Pump(addin)
         PrintState(addin)
