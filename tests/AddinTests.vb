@@ -33,6 +33,7 @@ Public Class AddinTests
     Private Const CheckInDraftAndContinueButtonId As String = "adxRibbonButton_67955946c64645b09a1132c04ce3c53f"
     Private Const PropertiesButtonId As String = "adxRibbonButton_becfc09cc8fc43128e810ed6b7b84569"
     Private Const PhraseLibraryOutlookButtonId As String = "adxRibbonButton_733591a7047643cd92fa8396f13f3bcd"
+    Private Const SwitchToEditModeButtonId As String = "adxRibbonButton_be6cee226c8348c8a86c0ebb5addf37f"
     Private Const CheckInButtonId As String = "adxRibbonButton_becfc09cc8fc43128e810ed6b7b84462"
     Private Const SaveAsPdfButtonId As String = "adxRibbonButton_960a2a1fc9ff49af97eb032a5b4e6fa0"
     Private Const DistributionMergeButtonId As String = "adxRibbonButton_62ebd4f9a54f4af49ab11f7d4324814b"
@@ -115,6 +116,16 @@ Public Class AddinTests
                                                             _serverOutput.AppendLine(line)
                                                         End SyncLock
                                                     End Sub, ioMap:=True)
+    End Sub
+
+    ''' <summary>The stand-in restarted on this test's data as change leaves it.</summary>
+    Private Sub ChangeData(change As Action(Of XDocument))
+        _server.Kill()
+        _server.WaitForExit()
+        Dim store = XDocument.Load(_data)
+        change(store)
+        store.Save(_data)
+        StartServer()
     End Sub
 
     ''' <summary>A document of the tree checked out to demo (user 1), its copy at checkOutPath.</summary>
@@ -255,12 +266,7 @@ Public Class AddinTests
     ' version is added and second keeps the check-out.
     <Fact>
     Public Sub CheckingInADocumentTheOtherUserHasCheckedOutIsRefused()
-        Dim store = XDocument.Load(_data)
-        store.Root.Element("records").Elements("Document").Single(Function(d) CStr(d.Attribute("id")) = "1000").SetAttributeValue("checkOutToId", 2)
-        _server.Kill()
-        _server.WaitForExit()
-        store.Save(_data)
-        StartServer()
+        ChangeData(Sub(store) store.Root.Element("records").Elements("Document").Single(Function(d) CStr(d.Attribute("id")) = "1000").SetAttributeValue("checkOutToId", 2))
         Dim output = RunHost("--word", "--open", _leaseAgreement, "--login", Account, Password, CheckInPublishedButtonId)
         Assert.Contains("Dialog MessageBoxForm ""GartaNia"": The document 1000 is not checked out by the user.", output)
         Dim data = XDocument.Load(_data)
@@ -300,6 +306,32 @@ Public Class AddinTests
         Dim afterClick = output.Substring(output.IndexOf("Click """ & PhraseLibraryOutlookButtonId & """: OnClick raised"))
         Assert.Contains("Outlook form GartaNia.Client.OutlookComAddIn.PhraseLibraryADXOlForm: shown", afterClick)
         Assert.DoesNotContain("@PL_OpenPhraseLibrary", afterClick)
+    End Sub
+
+    ' Switch to edit mode: besides demo's checked-out draft (whose copy logs the add-in on), Word opens
+    ' "Lease agreement" read-only from where GartaNia put it to read, a document of demo's recently
+    ' used list. The button checks it out to demo: Word saves it as the copy in the check-out folder.
+    <Fact>
+    Public Sub SwitchingToEditModeChecksTheReadDocumentOut()
+        Dim readCopy = Path.Combine(_hostDir, "GartaNia", "Read", "Lease agreement.docx")
+        Directory.CreateDirectory(Path.GetDirectoryName(readCopy))
+        File.Move(_leaseAgreement, readCopy)
+        ChangeData(Sub(store)
+                       store.Root.Element("nodes").Elements("Document").Single(Function(d) CStr(d.Attribute("id")) = "1000").SetAttributeValue("checkedoutto", 0)
+                       store.Root.Element("records").Elements("Document").Single(Function(d) CStr(d.Attribute("id")) = "1000").SetAttributeValue("checkOutToId", Nothing)
+                       store.Root.Element("records").Add(New XElement("MostRecentlyUsed", New XAttribute("userId", 1), New XAttribute("mostRecentlyUsedType", 1), New XAttribute("nodeType", 5),
+                           New XAttribute("recordId", 1000), New XAttribute("recordString", "1000|" & readCopy), New XAttribute("used", "2026-12-01 09:00:00Z"),
+                           New XAttribute("lastUsed", "2026-12-01 09:00:00Z"), New XAttribute("timesUsed", 1), New XAttribute("displayName", "Lease agreement"),
+                           New XAttribute("parentId", 100), New XAttribute("parentType", 3), New XAttribute("isOffline", 0), New XAttribute("offlineState", 0),
+                           New XAttribute("typeName", ""), New XAttribute("typeId", 1), New XAttribute("fileSize", 0), New XAttribute("Number", ""), New XAttribute("extension", "docx"),
+                           New XAttribute("fileId", 100), New XAttribute("majorVersion", 2), New XAttribute("minorVersion", 0), New XAttribute("created", "2026-02-01 10:05:00Z"),
+                           New XAttribute("lastEdited", "2026-11-20 14:30:00Z"), New XAttribute("pathToThumbnail", "")))
+                   End Sub)
+        Dim output = RunHost("--word", "--open", _document, "--read", readCopy, "--login", Account, Password, SwitchToEditModeButtonId)
+        Assert.Contains("Click """ & SwitchToEditModeButtonId & """: OnClick raised", output)
+        Dim node = XDocument.Load(_data).Root.Element("nodes").Elements("Document").Single(Function(d) CStr(d.Attribute("id")) = "1000")
+        Assert.Equal("1", CStr(node.Attribute("checkedoutto")))
+        Assert.Equal(File.ReadAllBytes(readCopy), File.ReadAllBytes(CStr(node.Attribute("checkOutPath"))))
     End Sub
 
     ' "Undo Edit" asks whether the changes are to be dropped (the host says yes): the document closes,

@@ -13,7 +13,7 @@
 ' The add-in's modal forms are answered by Dialogs (a person's answers; the login form with the
 ' account and password of --login).
 '
-'   xvfb-run -a mono AddinHost.exe [--word|--excel [--open file [--read-only]]] [--login account password] [--reply-to-file id] [--no-attachment] [--appointment] [--pick name] ["Save in GartaNia" ...]
+'   xvfb-run -a mono AddinHost.exe [--word|--excel [--open file] [--read file]] [--login account password] [--reply-to-file id] [--no-attachment] [--appointment] [--pick name] ["Save in GartaNia" ...]
 Module Program
 
     Private ReadOnly ExplorerRibbonId As String = "Microsoft.Outlook.Explorer"
@@ -150,22 +150,23 @@ Module Program
         Dim wordApp As Word.ApplicationClass = Nothing
         Dim excelApp As Excel.ApplicationClass = Nothing
         ' --open file: the document opened from that file (e.g. one checked out from GartaNia), else a new one.
-        ' --read-only: opened read-only (as GartaNia opens a document to read).
-        Dim readOnlyOpen As Object = args.Contains("--read-only")
-        args = args.Where(Function(a) a <> "--read-only").ToArray()
+        ' --read file: a document opened read-only once the add-in runs (as GartaNia opens one to read).
+        Dim read As Integer = Array.IndexOf(args, "--read")
+        Dim readFile As String = If(read >= 0 AndAlso read + 1 < args.Length, args(read + 1), Nothing)
+        If readFile IsNot Nothing Then args = args.Take(read).Concat(args.Skip(read + 2)).ToArray()
         Dim open As Integer = Array.IndexOf(args, "--open")
         Dim file As String = If(open >= 0 AndAlso open + 1 < args.Length, args(open + 1), Nothing)
         Dim document As Object
         If excel Then
             excelApp = New Excel.ApplicationClass()
-            document = If(file Is Nothing, excelApp.Workbooks.Add(), excelApp.Workbooks.Open(file, , readOnlyOpen))
+            document = If(file Is Nothing, excelApp.Workbooks.Add(), excelApp.Workbooks.Open(file))
         Else
             wordApp = New Word.ApplicationClass()
-            document = If(file Is Nothing, wordApp.Documents.Add(), wordApp.Documents.Open(CObj(file), , readOnlyOpen))
+            document = If(file Is Nothing, wordApp.Documents.Add(), wordApp.Documents.Open(CObj(file)))
         End If
         If file IsNot Nothing Then
             args = args.Take(open).Concat(args.Skip(open + 2)).ToArray()
-            Console.WriteLine("Document " & file & " opened" & If(CBool(readOnlyOpen), " read-only", ""))
+            Console.WriteLine("Document " & file & " opened")
         End If
         Dim addin As New GartaNia.Client.OutlookComAddIn.AddinModule()
         Console.WriteLine("Add-in: " & addin.AddinName & " (" & addin.Description & ")")
@@ -176,6 +177,11 @@ Module Program
         Console.WriteLine("AddinInitialize raised; host type " & addin.HostType.ToString())
         Pump(addin)
         PrintState(addin)
+        If readFile IsNot Nothing Then
+            Dim readOnlyOpen As Object = True
+            document = If(excel, CObj(excelApp.Workbooks.Open(readFile, , readOnlyOpen)), wordApp.Documents.Open(CObj(readFile), , readOnlyOpen))
+            Console.WriteLine("Document " & readFile & " opened read-only")
+        End If
         Dim ribbonId As String = If(excel, "Microsoft.Excel.Workbook", "Microsoft.Word.Document")
         Dim ribbonXml As String = addin.LoadRibbon(ribbonId)
         Console.WriteLine("Ribbon " & ribbonId & ": " & If(ribbonXml Is Nothing, 0, ribbonXml.Length) & " characters of ribbon XML")
