@@ -151,6 +151,22 @@ Partial Public Class JobHandler
                 Return ListAnswer(_Data.Records("AgendaMeeting").Where(Function(m) Attr(m, "agendaCommitteeId") = P_(p, "committeeId") AndAlso
                     (name = "Agenda_Meeting_LoadByCommitteeId" OrElse (name = "Agenda_MeetingLoadCompleted") = (CInt(If(Attr(m, "status") = "", "0", Attr(m, "status"))) >= MEETING_ENDED))).
                     OrderBy(Function(m) Attr(m, "start")))
+            Case "Agenda_MeetingSaveStatus"
+                Dim meeting As XElement = _Data.FindRecord("AgendaMeeting", "agendaMeetingId", P_(p, "meetingId"))
+                If meeting Is Nothing Then Return String.Empty
+                meeting.SetAttributeValue("status", P_(p, "status"))
+                SaveMeeting(meeting, userId)
+                Return String.Empty
+            Case "Agenda_MeetingDelete"
+                RemoveAgendaRecord("AgendaMeeting", "agendaMeetingId", P_(p, "meetingId"), NODETYPE_AGENDA_MEETING)
+                Return String.Empty
+            Case "Agenda_CommitteeDelete"
+                ' The committee leaves with its meetings.
+                For Each meeting As XElement In _Data.Records("AgendaMeeting").Where(Function(m) Attr(m, "agendaCommitteeId") = P_(p, "id")).ToList()
+                    RemoveAgendaRecord("AgendaMeeting", "agendaMeetingId", Attr(meeting, "agendaMeetingId"), NODETYPE_AGENDA_MEETING)
+                Next
+                RemoveAgendaRecord("Committee", "id", P_(p, "id"), NODETYPE_AGENDA_COMMITTEE)
+                Return String.Empty
             Case "Agenda_CommitteeMemberLoadByCommitteeId"
                 Return ListAnswer(_Data.Records("CommitteeMember").Where(Function(m) Attr(m, "committeeId") = P_(p, "committeeId")))
             Case "AgendaItem_Save"
@@ -247,6 +263,15 @@ Partial Public Class JobHandler
                 Return ListAnswer(_Data.Records("ExternalPublishedElement"))
             Case "ExternalPublishedElement_LoadByRecordId"
                 Return ListAnswer(_Data.Records("ExternalPublishedElement").Where(Function(e) Attr(e, "recordId") = P_(p, "recordId") AndAlso Attr(e, "tableId") = P_(p, "tableId")))
+            Case "ExternalPublishedElement_Republish"
+                ' The document's current content replaces the file on the site; the element is published anew.
+                Dim element As XElement = _Data.FindRecord("ExternalPublishedElement", "externalPublishedElementId", P_(p, "id"))
+                If element Is Nothing Then Return Nothing
+                Dim node As New XElement("ExternalPublishNode", New XAttribute("path", Attr(element, "externalPublishNode")), New XAttribute("name", Attr(element, "remoteParentName")))
+                Dim republished As XElement = PublishOnSite(Attr(element, "recordId"), Attr(element, "tableId"), Attr(element, "externalPublishSiteId"), node, user)
+                element.Remove()
+                _Data.Save()
+                Return ObjectAnswer(republished)
             Case "ExternalPublishedElement_Unpublish"
                 ' The file leaves the site, the element the list.
                 Dim element As XElement = _Data.FindRecord("ExternalPublishedElement", "externalPublishedElementId", P_(p, "id"))
@@ -420,6 +445,15 @@ Partial Public Class JobHandler
         End If
         Return id
     End Function
+
+    ''' <summary>The agenda record (element name, id attribute and id) leaves the data with its tree node.</summary>
+    Private Sub RemoveAgendaRecord(ByVal elementName As String, ByVal idAttribute As String, ByVal id As String, ByVal nodeType As Integer)
+        Dim record As XElement = _Data.FindRecord(elementName, idAttribute, id)
+        If record IsNot Nothing Then record.Remove()
+        Dim node As XElement = _Data.Nodes.FirstOrDefault(Function(n) Attr(n, "id") = id AndAlso Attr(n, "nodeType") = nodeType.ToString())
+        If node IsNot Nothing Then node.Remove()
+        _Data.Save()
+    End Sub
 
     ''' <summary>
     ''' The tree node (element name, id and node type) with the given name and parent: added, or

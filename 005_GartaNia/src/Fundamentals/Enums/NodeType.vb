@@ -111,8 +111,6 @@ Namespace Fundamentals.Enums
         DiscardingSettingsNode = 74
         DiscardingSettingsFolder = 75
         EverNoteNotebook = 76
-        AgendaFolderNode = 77
-        AgendaCommitteeNode = 78
         AgendaMeeting = 79
         AgendaItem = 80
         Shortcut = 81
@@ -127,6 +125,8 @@ Namespace Fundamentals.Enums
         AgendaItemFile = 90
         AgendaCommittee = 91
         AgendaFolder = 92
+        AgendaCommitteeNode = 91 ' another name of AgendaCommittee
+        AgendaFolderNode = 92 ' another name of AgendaFolder
         UserGroupNode = 93
         LetterMailingListNode = 94
         SearchCriteriaNode = 95

@@ -55,6 +55,9 @@ Namespace UserInterface
                 _Meetings.Visible = True
                 AgendaItemsExplorer.Visible = False
             Else
+                Dim node As Fundamentals.Model.Nodes.NodeBase = _AgendaTree?.SelectedNodeBase
+                _TreeMeeting = If(node IsNot Nothing AndAlso node.NodeType = Fundamentals.Enums.NodeType.AgendaMeeting,
+                                  Fundamentals.Model.Agenda.AgendaMeeting.LoadById(Common.MyApplication.Provider, node.Id, False), Nothing)
                 _Meetings.Visible = False
                 AgendaItemsExplorer.Visible = True
                 AgendaItemsExplorer.Node = _AgendaTree?.SelectedNodeBase
@@ -74,12 +77,17 @@ Namespace UserInterface
             End If
         End Sub
 
-        ''' <summary>The selected meeting (in the meeting list); Nothing when agenda items are listed.</summary>
+        ''' <summary>
+        ''' The selected meeting: in the meeting list, or the meeting selected in the tree whose agenda
+        ''' items are listed; Nothing when the agenda items of a folder are listed.
+        ''' </summary>
         Public ReadOnly Property SelectedMeeting As Fundamentals.Model.Agenda.AgendaMeeting
             Get
-                Return If(_Meetings.Visible, _Meetings.SelectedItem, Nothing)
+                Return If(_Meetings.Visible, _Meetings.SelectedItem, _TreeMeeting)
             End Get
         End Property
+
+        Private _TreeMeeting As Fundamentals.Model.Agenda.AgendaMeeting
 
         Public ReadOnly Property SelectedAgendaItem As OU.OUItem
             Get

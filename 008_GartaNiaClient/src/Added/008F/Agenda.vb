@@ -8,9 +8,11 @@ Namespace ActionModel
 
         ''' <summary>
         ''' AgendaAddCommittee makes a committee under the node Id/Type (the agenda root or a
-        ''' folder); CMD_CREATE_MEETING a meeting of the committee selected in the agenda tree.
-        ''' OK when the form saved; ActionId then holds the new id and the tree and the explorer
-        ''' show it.
+        ''' folder); CMD_CREATE_MEETING a meeting of the committee selected in the agenda tree; the
+        ''' properties jobs open the committee or meeting Id in its form, the delete jobs delete it;
+        ''' the lock, unlock, start and end buttons move the meeting Id on to their stage. OK when
+        ''' the form saved or the job was done; ActionId then holds the id and the tree and the
+        ''' explorer show it.
         ''' </summary>
         Protected Overrides Function ExecuteJob() As DialogResult
             Dim provider As Fundamentals.Model.Provider = Common.MyApplication.Provider
@@ -31,11 +33,73 @@ Namespace ActionModel
                     meeting.Status = Fundamentals.Model.Agenda.AgendaMeetingStatus.MeetingCreated
                     field = New UserInterface.Agenda.AgendaMeetingEditField(meeting)
                     title = Client.Label.GetLabel("@Agenda_NewMeeting")
+                Case Fundamentals.Enums.Job.Agenda_CommitteeEdit
+                    Dim committee As Fundamentals.Model.Agenda.Committee = Fundamentals.Model.Agenda.Committee.LoadById(provider, Id)
+                    If committee Is Nothing Then Return DialogResult.Cancel
+                    Using edit As New UserInterface.Agenda.CommitteeEditField(committee)
+                        Dim result As DialogResult = CommonFunctions.OpenGartaniaObjectDocument(edit.Key, edit, Client.Label.GetLabel("@General_Properties"))
+                        If result = DialogResult.OK Then
+                            ActionId = Id
+                            ReloadParentLevel(Me)
+                        End If
+                        Return result
+                    End Using
+                Case Fundamentals.Enums.Job.Agenda_CommitteeDelete
+                    Fundamentals.Model.Agenda.Committee.Delete(provider, Id)
+                    ReloadParentLevel(Me)
+                    Return DialogResult.OK
+                Case Fundamentals.Enums.Job.Agenda_MeetingOpenProperties, Fundamentals.Enums.Job.CMD_MEETING_SHOW_DETAILS
+                    Dim meeting As Fundamentals.Model.Agenda.AgendaMeeting = Fundamentals.Model.Agenda.AgendaMeeting.LoadById(provider, Id, False)
+                    If meeting Is Nothing Then Return DialogResult.Cancel
+                    field = New UserInterface.Agenda.AgendaMeetingEditField(meeting)
+                    title = Client.Label.GetLabel("@General_Properties")
+                Case Fundamentals.Enums.Job.Agenda_MeetingDelete
+                    Fundamentals.Model.Agenda.AgendaMeeting.Delete(provider, Id)
+                    Return Refresh(Me, reloadTree:=True)
+                Case Fundamentals.Enums.Job.CMD_MEETING_LOCK_AGENDA, Fundamentals.Enums.Job.CMD_MEETING_UNLOCK_APPENDIX
+                    Return SaveStatus(Me, Fundamentals.Model.Agenda.AgendaMeetingStatus.AgendaLocked)
+                Case Fundamentals.Enums.Job.CMD_MEETING_UNLOCK_AGENDA
+                    Return SaveStatus(Me, Fundamentals.Model.Agenda.AgendaMeetingStatus.MeetingCreated)
+                Case Fundamentals.Enums.Job.CMD_MEETING_LOCK_APPENDIX
+                    Return SaveStatus(Me, Fundamentals.Model.Agenda.AgendaMeetingStatus.AppendixLocked)
+                Case Fundamentals.Enums.Job.CMD_MEETING_START_MEETING
+                    Return SaveStatus(Me, Fundamentals.Model.Agenda.AgendaMeetingStatus.MeetingStarted)
+                Case Fundamentals.Enums.Job.CMD_MEETING_END_MEETING, Fundamentals.Enums.Job.CMD_MEETING_UNLOCK_MINUTES
+                    Return SaveStatus(Me, Fundamentals.Model.Agenda.AgendaMeetingStatus.MeetingEnded)
+                Case Fundamentals.Enums.Job.CMD_MEETING_LOCK_MINUTES
+                    Return SaveStatus(Me, Fundamentals.Model.Agenda.AgendaMeetingStatus.MinutesLocked)
                 Case Else
                     Return DialogResult.Cancel
             End Select
             Return ShowAndRefresh(Me, field, title)
         End Function
+
+        ''' <summary>The meeting action.Id moves on to the stage status (its lock, start and end buttons).</summary>
+        Private Shared Function SaveStatus(action As ActionBase, status As Fundamentals.Model.Agenda.AgendaMeetingStatus) As DialogResult
+            If action.Id <= 0 Then Return DialogResult.Cancel
+            Fundamentals.Model.Agenda.AgendaMeeting.SaveStatus(Common.MyApplication.Provider, action.Id, status)
+            action.ActionId = action.Id
+            Return Refresh(action, reloadTree:=False)
+        End Function
+
+        ''' <summary>The explorer (and, with reloadTree, the selected tree node's children) show the agenda anew; OK.</summary>
+        Private Shared Function Refresh(action As ActionBase, reloadTree As Boolean) As DialogResult
+            Dim tree As UI.GartaniaTreeView.GartaniaTreeView = TryCast(action.Tree, UI.GartaniaTreeView.GartaniaTreeView)
+            If reloadTree AndAlso tree IsNot Nothing AndAlso tree.SelectedNode IsNot Nothing Then tree.LoadChildNodes(tree.SelectedNode)
+            Dim agendaExplorer As UserInterface.AgendaExplorer = TryCast(action.Explorer, UserInterface.AgendaExplorer)
+            If agendaExplorer IsNot Nothing Then agendaExplorer.RefreshItem(action.ActionId, Fundamentals.Enums.NodeType.AgendaMeeting, action.ActionId > 0)
+            Return DialogResult.OK
+        End Function
+
+        ''' <summary>The tree shows the level of the selected node (a committee renamed or deleted) anew, its parent selected.</summary>
+        Private Shared Sub ReloadParentLevel(action As ActionBase)
+            Dim tree As UI.GartaniaTreeView.GartaniaTreeView = TryCast(action.Tree, UI.GartaniaTreeView.GartaniaTreeView)
+            If tree Is Nothing OrElse tree.SelectedNode Is Nothing OrElse tree.SelectedNode.Parent Is Nothing Then Return
+            Dim parent As DevComponents.AdvTree.Node = tree.SelectedNode.Parent
+            tree.SelectedNode = parent
+            tree.LoadChildNodes(parent)
+            parent.Expand()
+        End Sub
 
         ''' <summary>
         ''' A new agenda item of the meeting action.Id (the agenda item job of the agenda ribbon,

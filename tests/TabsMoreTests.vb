@@ -1,0 +1,219 @@
+Imports System.IO
+Imports System.Windows.Forms
+Imports GartaNia.Fundamentals.Model
+
+' More jobs of the client's other ribbon tabs (issue 20), as TabsTests runs them: the agenda's
+' meeting stages and the properties and delete buttons of its committees and meetings, and
+' republishing a document on an external site.
+Public Class TabsMoreTests
+
+    <Fact>
+    Public Sub AgendaStages_TheLockUnlockStartAndEndButtonsMoveTheMeetingOnAsItsStatusLetsThem()
+        Dim port = ServerStandIn.FreePort()
+        Dim data = ServerStandIn.CopyData()
+        Dim server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("TabsMoreTests.server.log"))
+        Try
+            Dim output = ExplorerTry.RunInOwnProcess(port, "AgendaStages")
+            Assert.Contains("stages: AgendaLockAgendaButtonItem 1, AgendaUnlockAgendaGartaNiaRibbonButton 0, AgendaLockAgendaButtonItem 1, AgendaStartMeetingButtonItem 3, AgendaStartMeetingButtonItem 4", output)
+            Assert.DoesNotContain("failed", output)
+            Assert.Equal("4", XDocument.Load(data).Root.Element("records").Elements("AgendaMeeting").Single().Attribute("status").Value)
+        Finally
+            If Not server.HasExited Then server.Kill()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AgendaObjects_ACommitteeIsRenamedItsMeetingOpenedAndRetitledAndBothAreDeleted()
+        Dim port = ServerStandIn.FreePort()
+        Dim data = ServerStandIn.CopyData()
+        Dim server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("TabsMoreTests.server.log"))
+        Try
+            Dim output = ExplorerTry.RunInOwnProcess(port, "AgendaObjects")
+            Assert.Contains("committees after the properties: Board of directors", output)
+            Assert.Contains("meetings after the details: Annual board meeting", output)
+            Assert.Contains("meetings after the delete: (none)", output)
+            Assert.Contains("committees after the delete: (none)", output)
+            Assert.DoesNotContain("failed", output)
+            Dim records = XDocument.Load(data).Root.Element("records")
+            Assert.Empty(records.Elements("Committee"))
+            Assert.Empty(records.Elements("AgendaMeeting"))
+        Finally
+            If Not server.HasExited Then server.Kill()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Republish_ADocumentPublishedOnAFileSiteIsWrittenThereAgain()
+        Dim port = ServerStandIn.FreePort()
+        Dim data = ServerStandIn.CopyData()
+        Dim site = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        AddBalanceSheetContent(data, Text.Encoding.UTF8.GetBytes("Balance sheet 2025"),
+            New XElement("ExternalPublishSite", New XAttribute("externalPublishSiteId", "1"), New XAttribute("name", "Annual reports"), New XAttribute("type", "5"),
+                New XAttribute("targetSiteUrl", site), New XAttribute("graphAPIClientID", ""), New XAttribute("publishAsName", ""), New XAttribute("userName", ""),
+                New XAttribute("password", ""), New XAttribute("position", "1"), New XAttribute("userNames", ""), New XAttribute("userGroups", ""),
+                New XAttribute("publishAsPdf", "3"), New XAttribute("fixedPath", "published")))
+        Dim server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("TabsMoreTests.server.log"), ioMap:=True)
+        Try
+            Dim output = ExplorerTry.RunInOwnProcess(port, "Republish")
+            Assert.Contains("removed from the site: True", output)
+            Assert.Contains("republished: Balance sheet.xlsx on Annual reports, on the site: Balance sheet 2025", output)
+            Assert.DoesNotContain("failed:", output)
+            Assert.Single(XDocument.Load(data).Root.Element("records").Elements("ExternalPublishedElement"))
+        Finally
+            If Not server.HasExited Then server.Kill()
+        End Try
+    End Sub
+End Class
+
+''' <summary>What the agenda tries share: the tab opened with a committee and a meeting of it.</summary>
+Public Module AgendaMoreTry
+    ''' <summary>
+    ''' Opens the Agenda tab; a committee (name) and a meeting of it (title) are made through 009's
+    ''' model under the agenda root, the committee selected in the tree (focused) and the meeting in
+    ''' the explorer's list. The tree and the meeting's id.
+    ''' </summary>
+    Public Function OpenMeeting(explorer As Form, name As String, title As String, ByRef meetingId As Integer) As DevComponents.AdvTree.AdvTree
+        OnUi(explorer, Sub() CType(Member(explorer, "AgendaButtonItem"), DevComponents.DotNetBar.BaseItem).RaiseClick())
+        Dim tree = CType(Member(explorer, "AgendaTree"), DevComponents.AdvTree.AdvTree)
+        Dim root = OnUi(explorer, Function() tree.Nodes(0))
+        Dim provider = Global.GartaNia.Client.Common.MyApplication.Provider
+        Dim rootNode = CType(root.Tag, Nodes.NodeBase)
+        Dim committee = Agenda.Committee.Create(provider)
+        committee.Name = name
+        committee.ParentId = rootNode.Id
+        committee.ParentType = rootNode.NodeType
+        committee.Id = Agenda.Committee.Save(provider, committee)
+        Dim meeting = Agenda.AgendaMeeting.Create(provider)
+        meeting.AgendaCommitteeId = committee.Id
+        meeting.Title = title
+        meeting.StartLocalTime = New Date(2027, 1, 14, 10, 0, 0)
+        meeting.EndLocalTime = meeting.StartLocalTime.AddHours(2)
+        meeting.Status = Agenda.AgendaMeetingStatus.MeetingCreated
+        meetingId = Agenda.AgendaMeeting.Save(provider, meeting)
+        OnUi(explorer, Sub() CType(tree, Object).LoadChildNodes(root))
+        Dim committeeNode = ExplorerTry.ShowChildren(explorer, root, name)
+        OnUi(explorer, Sub()
+                           tree.Focus()
+                           tree.SelectedNode = committeeNode
+                       End Sub)
+        Threading.Thread.Sleep(1000)
+        Return tree
+    End Function
+
+    ''' <summary>Selects the meeting in the agenda explorer's list (the list has the focus).</summary>
+    Public Sub SelectMeeting(explorer As Form, meetingId As Integer)
+        Dim meetings = CType(Member(Member(explorer, "AgendaExplorer"), "_Meetings"), Control)
+        OnUi(explorer, Sub()
+                           meetings.Focus()
+                           CType(meetings, Object).SelectItem(meetingId, Global.GartaNia.Fundamentals.Enums.NodeType.AgendaMeeting)
+                       End Sub)
+        Threading.Thread.Sleep(500)
+    End Sub
+
+    ''' <summary>The names of the tree node's children, "(none)" when it has none.</summary>
+    Public Function NodeNames(explorer As Form, node As DevComponents.AdvTree.Node) As String
+        Return OnUi(explorer, Function() If(node.Nodes.Count = 0, "(none)", String.Join(", ", node.Nodes.Cast(Of DevComponents.AdvTree.Node)().Select(Function(n) n.Text))))
+    End Function
+
+    ''' <summary>The titles of the meetings the agenda explorer lists, "(none)" when it lists none.</summary>
+    Public Function Meetings(explorer As Form) As String
+        Dim listed = OnUi(explorer, Function() CType(Member(Member(Member(explorer, "AgendaExplorer"), "_Meetings"), "Items"), IEnumerable).Cast(Of Agenda.AgendaMeeting)().Select(Function(m) m.Title).ToList())
+        Return If(listed.Count = 0, "(none)", String.Join(", ", listed))
+    End Function
+End Module
+
+''' <summary>
+''' Agenda stages: with a new meeting selected in the tree (its agenda items listed) demo locks its
+''' agenda, unlocks it, locks it again, starts the meeting and ends it, each with the button the
+''' meeting's status gives that job.
+''' </summary>
+Public Module AgendaStagesTry
+    Public Sub Run(explorer As Form)
+        Dim meetingId As Integer
+        Dim tree = OpenMeeting(explorer, "Finance committee", "Board meeting", meetingId)
+        Dim meeting = ExplorerTry.ShowChildren(explorer, OnUi(explorer, Function() tree.SelectedNode), "Board meeting")
+        OnUi(explorer, Sub()
+                           tree.SelectedNode = meeting
+                           Member(Member(explorer, "AgendaExplorer"), "AgendaItemsExplorer").FocusGrid()
+                       End Sub)
+        Threading.Thread.Sleep(1000)
+        Dim provider = Global.GartaNia.Client.Common.MyApplication.Provider
+        Dim stages As New List(Of String)
+        For Each button In {"AgendaLockAgendaButtonItem", "AgendaUnlockAgendaGartaNiaRibbonButton", "AgendaLockAgendaButtonItem", "AgendaStartMeetingButtonItem", "AgendaStartMeetingButtonItem"}
+            OnUi(explorer, Sub() CType(Member(explorer, button), DevComponents.DotNetBar.BaseItem).RaiseClick())
+            stages.Add(button & " " & CInt(Agenda.AgendaMeeting.LoadById(provider, meetingId, False).Status))
+        Next
+        Console.WriteLine("stages: " & String.Join(", ", stages))
+    End Sub
+End Module
+
+''' <summary>
+''' Agenda objects: demo renames a committee in its properties, opens its meeting with a double-click
+''' and retitles it, deletes the meeting and then the committee, each through the main window's
+''' committee or meeting action with the job its properties or delete button carries.
+''' </summary>
+Public Module AgendaObjectsTry
+    Public Sub Run(explorer As Form)
+        Dim meetingId As Integer
+        Dim tree = OpenMeeting(explorer, "Finance committee", "Board meeting", meetingId)
+        Dim root = OnUi(explorer, Function() tree.Nodes(0))
+        Dim host As Form = Nothing
+        explorer.BeginInvoke(New MethodInvoker(Sub() TabsTry.CallMember(explorer, "PerformAgendaCommitteeAction", Global.GartaNia.Fundamentals.Enums.Job.Agenda_CommitteeEdit)))
+        Dim field = WaitForObjectForm(host)
+        OnUi(host, Sub() CType(Member(field, "_NameBox"), TextBox).Text = "Board of directors")
+        ClickChildButton(field)
+        Threading.Thread.Sleep(1000)
+        Console.WriteLine("committees after the properties: " & NodeNames(explorer, root))
+
+        Dim committee = OnUi(explorer, Function() root.Nodes(0))
+        OnUi(explorer, Sub() tree.SelectedNode = committee)
+        Threading.Thread.Sleep(1000)
+        SelectMeeting(explorer, meetingId)
+        explorer.BeginInvoke(New MethodInvoker(Sub() TabsTry.CallMember(explorer, "OnMeetingExplorerSelectionDblClicked")))
+        field = WaitForObjectForm(host)
+        OnUi(host, Sub() CType(Member(field, "_TitleBox"), TextBox).Text = "Annual board meeting")
+        ClickChildButton(field)
+        Threading.Thread.Sleep(1000)
+        OnUi(explorer, Sub() Member(explorer, "AgendaExplorer").RefreshList())
+        Console.WriteLine("meetings after the details: " & Meetings(explorer))
+
+        SelectMeeting(explorer, meetingId)
+        OnUi(explorer, Sub() TabsTry.CallMember(explorer, "PerformMeetingAction", Global.GartaNia.Fundamentals.Enums.Job.Agenda_MeetingDelete))
+        Console.WriteLine("meetings after the delete: " & Meetings(explorer))
+
+        OnUi(explorer, Sub()
+                           tree.Focus()
+                           tree.SelectedNode = committee
+                           TabsTry.CallMember(explorer, "PerformAgendaCommitteeAction", Global.GartaNia.Fundamentals.Enums.Job.Agenda_CommitteeDelete)
+                       End Sub)
+        Console.WriteLine("committees after the delete: " & NodeNames(explorer, root))
+    End Sub
+End Module
+
+''' <summary>
+''' Republishing: demo publishes the document Balance sheet on the file site Annual reports; the
+''' file then leaves the site, and demo republishes the element marked on the external publishing
+''' tab, which writes the document there again.
+''' </summary>
+Public Module RepublishTry
+    Public Sub Run(explorer As Form)
+        SelectBalanceSheet(explorer)
+        Dim site = ExternalPublish.ExternalPublishSite.LoadById(Global.GartaNia.Client.Common.MyApplication.Provider, 1)
+        OnUi(explorer, Sub() TabsTry.CallMember(explorer, "ExternalPublishGeneral_Click", New DevComponents.DotNetBar.ButtonItem With {.Tag = site}, EventArgs.Empty))
+        OnUi(explorer, Sub() CType(Member(explorer, "EPButtonItem"), DevComponents.DotNetBar.BaseItem).RaiseClick())
+        Dim list = CType(Member(explorer, "EPElementsExplorer"), Global.GartaNia.Client.UserInterface.Forms.ExternalPublish.ExternalPublishedElementsExplorer)
+        Dim rows = OnUi(explorer, Function()
+                                      list.Reload()
+                                      Return list.Items.ToList()
+                                  End Function)
+        Dim file = rows.Single().Element.Location.Replace("\"c, "/"c)
+        IO.File.Delete(file)
+        Console.WriteLine("removed from the site: " & Not IO.File.Exists(file))
+        OnUi(explorer, Sub()
+                           rows.ForEach(Sub(r) r.Marked = True)
+                           TabsTry.CallMember(explorer, "EPRepublishMarkedButtonItem_Click", Nothing, EventArgs.Empty)
+                       End Sub)
+        Dim republished = OnUi(explorer, Function() list.Items.Single().Element)
+        Console.WriteLine("republished: {0} on {1}, on the site: {2}", republished.PublishName, republished.ExternalPublishSiteName, IO.File.ReadAllText(republished.Location.Replace("\"c, "/"c)))
+    End Sub
+End Module
