@@ -3,8 +3,8 @@ Imports System.Windows.Forms
 Imports GartaNia.Fundamentals.Model
 
 ' More jobs of the client's other ribbon tabs (issue 20), as TabsTests runs them: the agenda's
-' meeting stages and the properties and delete buttons of its committees and meetings, and
-' republishing a document on an external site.
+' meeting stages and the properties and delete jobs of its committees and meetings, republishing a
+' document on an external site, and sending several documents for signing in one envelope.
 Public Class TabsMoreTests
 
     <Fact>
@@ -63,7 +63,78 @@ Public Class TabsMoreTests
             If Not server.HasExited Then server.Kill()
         End Try
     End Sub
+
+    <Fact>
+    Public Sub MultiSigning_TheDocumentsSelectedTogetherAreSentForSigningInOneEnvelope()
+        Dim signingUrl As String = Nothing
+        Dim apiKey As Guid
+        Dim signing = StartSigningService(signingUrl, apiKey)
+        Dim port = ServerStandIn.FreePort()
+        Dim data = ServerStandIn.CopyData()
+        Dim server As Process = Nothing
+        Try
+            AddBalanceSheetContent(data, Text.Encoding.UTF8.GetBytes("Balance sheet 2025"))
+            ' A second document of the file: Notes, with its record, active version and content.
+            Dim document = XDocument.Load(data)
+            Dim balanceSheet = document.Root.Element("nodes").Elements("Document").Single(Function(d) d.Attribute("id").Value = "1002")
+            Dim notes = New XElement(balanceSheet)
+            notes.SetAttributeValue("id", "1090")
+            notes.SetAttributeValue("name", "Notes")
+            notes.SetAttributeValue("extension", "txt")
+            balanceSheet.AddAfterSelf(notes)
+            Dim records = document.Root.Element("records")
+            Dim record = New XElement(records.Elements("Document").Single(Function(d) d.Attribute("id").Value = "1002"))
+            record.SetAttributeValue("id", "1090")
+            record.SetAttributeValue("title", "Notes")
+            record.SetAttributeValue("extension", "txt")
+            Dim version = New XElement(records.Elements("DocumentVersion").Single(Function(v) v.Attribute("id").Value = "5003"))
+            version.SetAttributeValue("id", "5090")
+            version.SetAttributeValue("documentId", "1090")
+            version.SetAttributeValue("contentPath", "notes.txt")
+            records.Add(record, version, New XElement("DocumentContent", New XAttribute("path", "notes.txt"), New XAttribute("extension", "txt"),
+                                                       New XAttribute("content", Convert.ToBase64String(Text.Encoding.UTF8.GetBytes("Notes to the accounts")))))
+            document.Save(data)
+            PointAtSigningService(data, signingUrl, apiKey)
+            server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("TabsMoreTests.server.log"))
+
+            Dim output = ExplorerTry.RunInOwnProcess(port, "MultiSigning")
+            Assert.Contains("selected: 2", output)
+            Assert.DoesNotContain("failed:", output)
+            Using web As New Net.WebClient()
+                web.Headers("apikey") = apiKey.ToString()
+                Dim sent = Assert.Single(Newtonsoft.Json.Linq.JArray.Parse(web.DownloadString(signingUrl & "42/envelopes")))
+                web.Headers("apikey") = apiKey.ToString()
+                Dim documents = Newtonsoft.Json.Linq.JArray.Parse(web.DownloadString(signingUrl & "42/envelopedocuments"))
+                Assert.Equal({"Balance sheet", "Notes"}, documents.Where(Function(d) d("EnvelopeId").ToString() = sent("EnvelopeId").ToString()).Select(Function(d) d("Name").ToString()).OrderBy(Function(t) t))
+            End Using
+        Finally
+            If server IsNot Nothing AndAlso Not server.HasExited Then server.Kill()
+            If Not signing.HasExited Then signing.Kill()
+        End Try
+    End Sub
 End Class
+
+''' <summary>
+''' Signing of several documents: demo selects both documents of the file and asks for their
+''' electronic signing with the ribbon's button, to Anne Berg.
+''' </summary>
+Public Module MultiSigningTry
+    Public Sub Run(explorer As Form)
+        SelectBalanceSheet(explorer)
+        Dim grid = Member(explorer, "OUTreeExplorer")
+        OnUi(explorer, Sub() grid.SetSelectedRowIndexList(Enumerable.Range(0, CInt(grid.RowsCount)).ToList()))
+        Console.WriteLine("selected: " & OnUi(explorer, Function() CInt(grid.SelectedItems.Count)))
+        explorer.BeginInvoke(New MethodInvoker(Sub() CType(Member(explorer, "SignelectronicallyButtonItem"), DevComponents.DotNetBar.BaseItem).RaiseClick()))
+        Dim host As Form = Nothing
+        Dim field = WaitForObjectForm(host)
+        OnUi(host, Sub()
+                       CType(Member(field, "_NameBox"), TextBox).Text = "Anne Berg"
+                       CType(Member(field, "_EmailBox"), TextBox).Text = "anne@havn.example"
+                   End Sub)
+        ClickChildButton(field)
+        Threading.Thread.Sleep(3000)
+    End Sub
+End Module
 
 ''' <summary>What the agenda tries share: the tab opened with a committee and a meeting of it.</summary>
 Public Module AgendaMoreTry

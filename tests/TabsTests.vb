@@ -123,31 +123,16 @@ Public Class TabsTests
     End Sub
     <Fact>
     Public Sub Signing_ADocumentIsSentForSigningToTheSigningServiceAndTheEnvelopeIsKept()
-        Dim signingPort = ServerStandIn.FreePort()
-        Dim signingUrl = $"http://127.0.0.1:{signingPort}/"
-        Dim signing As New Process With {.StartInfo = New ProcessStartInfo("mono", $"""{Path.Combine(ServerStandIn.Folder, "..", "SigningApi", "bin", "Debug", "SigningApi.exe")}"" {signingPort} gartania access-key") With {
-            .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True}}
-        signing.Start()
+        Dim signingUrl As String = Nothing
+        Dim apiKey As Guid
+        Dim signing = StartSigningService(signingUrl, apiKey)
         Dim port = ServerStandIn.FreePort()
         Dim data = ServerStandIn.CopyData()
         Dim server As Process = Nothing
         Try
-            ' The installation's account at the signing service, and the settings that lead 044 to it.
-            Dim apiKey = Guid.NewGuid()
-            For attempt = 1 To 50
-                Try
-                    SigningServer.Account.CreateAccount(signingUrl, "gartania", "access-key", apiKey, "42", "Example Ltd")
-                    Exit For
-                Catch ex As Exception When attempt < 50
-                    Threading.Thread.Sleep(200)
-                End Try
-            Next
             Dim content = Text.Encoding.UTF8.GetBytes("Balance sheet 2025: assets 1,200, liabilities 800")
             AddBalanceSheetContent(data, content)
-            Dim document = XDocument.Load(data)
-            document.Root.Element("settings").Add(From setting In {({"607", signingUrl}), ({"2718", "42"}), ({"2719", apiKey.ToString()})}
-                                                  Select New XElement("Value", New XAttribute("setting", setting(0)), New XAttribute("value", setting(1)), New XAttribute("userValue", ""), New XAttribute("allowUserSetting", "0")))
-            document.Save(data)
+            PointAtSigningService(data, signingUrl, apiKey)
             server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("TabsTests.server.log"))
 
             Dim output = ExplorerTry.RunInOwnProcess(port, "Signing")
@@ -247,6 +232,36 @@ Public Module TabsTry
         records.Add(XElement.Parse("<Document id=""1002"" parentId=""101"" parentType=""3"" fileId=""101"" fileStatus=""0"" title=""Balance sheet"" phraseMergeType=""0"" DocumentTypeId=""1"" extension=""xlsx"" created=""2026-11-02 09:15:00Z"" lastEdited=""2026-11-02 09:15:00Z"" lastUsed=""2026-11-02 09:15:00Z"" type=""0"" number="""" published=""0001-01-01 00:00:00Z"" offlineState=""0"" deletedDate=""0001-01-01 00:00:00Z"" properties_LastEdited=""2026-11-02 09:15:00Z"" attachmentCount=""0"" linkType=""0"" disableMerge=""0"" documentUsageType=""0"" checkOutDate=""0001-01-01 00:00:00Z"" isUsedAsLetterMergeSource=""0"" isLetterMergeSourceShortcut=""0"" canViewDocument=""1"" enableArchiving=""0"" automaticDiscardingState=""0"" automaticDiscardedDate=""0001-01-01 00:00:00Z"" deliveryType=""0"" permissionRootRecordId=""0"" permissionRootTableId=""0"" permissionsDisconnected=""0"" identityType=""0"" sqlServerUtcDate=""2026-11-02 09:15:00Z"" visitStatus=""0"" documentDirection=""0"" publicAccess=""0"" publicAccessStatus=""0"" certifiedBySigning=""0""><referencedExcelDocuments /></Document>"),
                     New XElement("DocumentContent", New XAttribute("path", "balance-sheet.xlsx"), New XAttribute("extension", "xlsx"), New XAttribute("content", Convert.ToBase64String(content))), more)
         records.Elements("DocumentVersion").Single(Function(v) v.Attribute("id").Value = "5003").SetAttributeValue("contentPath", "balance-sheet.xlsx")
+        document.Save(data)
+    End Sub
+
+    ''' <summary>
+    ''' Starts the signing service's stand-in (stubs/SigningApi) on a free port and makes the
+    ''' installation's account there (url and apiKey); the process.
+    ''' </summary>
+    Public Function StartSigningService(ByRef signingUrl As String, ByRef apiKey As Guid) As Process
+        Dim signingPort = ServerStandIn.FreePort()
+        signingUrl = $"http://127.0.0.1:{signingPort}/"
+        Dim signing As New Process With {.StartInfo = New ProcessStartInfo("mono", $"""{Path.Combine(ServerStandIn.Folder, "..", "SigningApi", "bin", "Debug", "SigningApi.exe")}"" {signingPort} gartania access-key") With {
+            .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True}}
+        signing.Start()
+        apiKey = Guid.NewGuid()
+        For attempt = 1 To 50
+            Try
+                SigningServer.Account.CreateAccount(signingUrl, "gartania", "access-key", apiKey, "42", "Example Ltd")
+                Exit For
+            Catch ex As Exception When attempt < 50
+                Threading.Thread.Sleep(200)
+            End Try
+        Next
+        Return signing
+    End Function
+
+    ''' <summary>The settings that lead 044 to the signing service (url, account 42, apiKey) in the data.</summary>
+    Public Sub PointAtSigningService(data As String, signingUrl As String, apiKey As Guid)
+        Dim document = XDocument.Load(data)
+        document.Root.Element("settings").Add(From setting In {({"607", signingUrl}), ({"2718", "42"}), ({"2719", apiKey.ToString()})}
+                                              Select New XElement("Value", New XAttribute("setting", setting(0)), New XAttribute("value", setting(1)), New XAttribute("userValue", ""), New XAttribute("allowUserSetting", "0")))
         document.Save(data)
     End Sub
 
