@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Imports GartaNia.Fundamentals.Model
 
 ' More jobs of the client's other ribbon tabs (issue 20), as TabsTests runs them: the agenda's
-' meeting stages and the properties and delete jobs of its committees and meetings, republishing a
+' meeting stages, its folders and the properties and delete jobs of its committees and meetings, republishing a
 ' document on an external site, and sending several documents for signing in one envelope.
 Public Class TabsMoreTests
 
@@ -37,6 +37,22 @@ Public Class TabsMoreTests
             Dim records = XDocument.Load(data).Root.Element("records")
             Assert.Empty(records.Elements("Committee"))
             Assert.Empty(records.Elements("AgendaMeeting"))
+        Finally
+            If Not server.HasExited Then server.Kill()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AgendaFolders_AFolderIsMadeWithItsButtonAndDeleted()
+        Dim port = ServerStandIn.FreePort()
+        Dim data = ServerStandIn.CopyData()
+        Dim server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("TabsMoreTests.server.log"))
+        Try
+            Dim output = ExplorerTry.RunInOwnProcess(port, "AgendaFolders")
+            Assert.Contains("folders after the new folder: Minutes", output)
+            Assert.Contains("folders after the delete: (none)", output)
+            Assert.DoesNotContain("failed", output)
+            Assert.Empty(XDocument.Load(data).Root.Element("records").Elements("AgendaFolder"))
         Finally
             If Not server.HasExited Then server.Kill()
         End Try
@@ -258,6 +274,34 @@ Public Module AgendaObjectsTry
                            TabsTry.CallMember(explorer, "PerformAgendaCommitteeAction", Global.GartaNia.Fundamentals.Enums.Job.Agenda_CommitteeDelete)
                        End Sub)
         Console.WriteLine("committees after the delete: " & NodeNames(explorer, root))
+    End Sub
+End Module
+
+''' <summary>
+''' Agenda folders: demo makes a folder at the agenda's top with the new-folder button and deletes
+''' it (the main window's folder action with the delete button's job).
+''' </summary>
+Public Module AgendaFoldersTry
+    Public Sub Run(explorer As Form)
+        OnUi(explorer, Sub() CType(Member(explorer, "AgendaButtonItem"), DevComponents.DotNetBar.BaseItem).RaiseClick())
+        Dim tree = CType(Member(explorer, "AgendaTree"), DevComponents.AdvTree.AdvTree)
+        Dim root = OnUi(explorer, Function() tree.Nodes(0))
+        OnUi(explorer, Sub() tree.SelectedNode = root)
+        Dim host As Form = Nothing
+        explorer.BeginInvoke(New MethodInvoker(Sub() CType(Member(explorer, "AgendaFolderAddGartaNiaRibbonButton"), DevComponents.DotNetBar.BaseItem).RaiseClick()))
+        Dim field = WaitForObjectForm(host)
+        OnUi(host, Sub() CType(Member(field, "_NameBox"), TextBox).Text = "Minutes")
+        ClickChildButton(field)
+        Threading.Thread.Sleep(1000)
+        Console.WriteLine("folders after the new folder: " & NodeNames(explorer, root))
+
+        ExplorerTry.ShowChildren(explorer, root, "Minutes")
+        OnUi(explorer, Sub()
+                           tree.Focus()
+                           tree.SelectedNode = root.Nodes(0)
+                           TabsTry.CallMember(explorer, "PerformAgendaFolderAction", Global.GartaNia.Fundamentals.Enums.Job.Agenda_FolderDelete)
+                       End Sub)
+        Console.WriteLine("folders after the delete: " & NodeNames(explorer, root))
     End Sub
 End Module
 

@@ -13,6 +13,7 @@ Partial Public Class JobHandler
     Private Const ALERT_EVENT_NOTIFICATION As Integer = 5
     Private Const NODETYPE_AGENDA_MEETING As Integer = 79
     Private Const NODETYPE_AGENDA_COMMITTEE As Integer = 91
+    Private Const NODETYPE_AGENDA_FOLDER As Integer = 92
     Private Const NODETYPE_JOURNAL_ITEM As Integer = 49
     Private Const NODETYPE_JOURNAL_TOP As Integer = 380
     Private Const MEETING_ENDED As Integer = 4
@@ -151,6 +152,17 @@ Partial Public Class JobHandler
                 Return ListAnswer(_Data.Records("AgendaMeeting").Where(Function(m) Attr(m, "agendaCommitteeId") = P_(p, "committeeId") AndAlso
                     (name = "Agenda_Meeting_LoadByCommitteeId" OrElse (name = "Agenda_MeetingLoadCompleted") = (CInt(If(Attr(m, "status") = "", "0", Attr(m, "status"))) >= MEETING_ENDED))).
                     OrderBy(Function(m) Attr(m, "start")))
+            Case "Agenda_FolderSave"
+                Dim folder As XElement = FirstObject(P_(p, "folder"))
+                folder.Name = "AgendaFolder"
+                Dim folderId As Integer = SaveRecord(folder, "AgendaFolder", "id")
+                SetTreeNode("AgendaFolderNode", folderId, NODETYPE_AGENDA_FOLDER, Attr(folder, "name"), Attr(folder, "parentId"), Attr(folder, "parentType"), New XAttribute("hasContent", "0"))
+                Return folderId.ToString()
+            Case "Agenda_FolderLoadById"
+                Return ObjectAnswer(_Data.FindRecord("AgendaFolder", "id", P_(p, "id")))
+            Case "Agenda_FolderDelete"
+                RemoveAgendaRecord("AgendaFolder", "id", P_(p, "id"), NODETYPE_AGENDA_FOLDER)
+                Return String.Empty
             Case "Agenda_MeetingSaveStatus"
                 Dim meeting As XElement = _Data.FindRecord("AgendaMeeting", "agendaMeetingId", P_(p, "meetingId"))
                 If meeting Is Nothing Then Return String.Empty

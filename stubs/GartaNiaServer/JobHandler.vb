@@ -256,8 +256,9 @@ Partial Public Class JobHandler
                  "GetIsDocumentDeleted", "LoadAllDocumentStatus", "SaveCheckOutInfo"
                 Return RunAddinJob(name, p, caller)
 
-            ' ---- the other tabs' further jobs: meeting stages, deleting agenda objects, republishing, task lists (JobHandler.Tabs.vb) ----
-            Case "Agenda_MeetingSaveStatus", "Agenda_MeetingDelete", "Agenda_CommitteeDelete", "ExternalPublishedElement_Republish"
+            ' ---- the other tabs' further jobs: meeting stages, agenda folders, deleting agenda objects, republishing (JobHandler.Tabs.vb) ----
+            Case "Agenda_MeetingSaveStatus", "Agenda_MeetingDelete", "Agenda_CommitteeDelete", "ExternalPublishedElement_Republish",
+                 "Agenda_FolderSave", "Agenda_FolderLoadById", "Agenda_FolderDelete"
                 Return RunTabsJob(name, p, caller)
             ' ---- what the user may do on a record (JobHandler.Permission.vb) ----
             Case "LoadPermission", "HasPermission"

@@ -9,7 +9,8 @@ Namespace ActionModel
         ''' <summary>
         ''' AgendaAddCommittee makes a committee under the node Id/Type (the agenda root or a
         ''' folder); CMD_CREATE_MEETING a meeting of the committee selected in the agenda tree; the
-        ''' properties jobs open the committee or meeting Id in its form, the delete jobs delete it;
+        ''' AgendaAddFolder a folder there; the properties jobs open the committee or meeting Id in
+        ''' its form, the delete jobs delete it (and a folder);
         ''' the lock, unlock, start and end buttons move the meeting Id on to their stage. OK when
         ''' the form saved or the job was done; ActionId then holds the id and the tree and the
         ''' explorer show it.
@@ -33,6 +34,16 @@ Namespace ActionModel
                     meeting.Status = Fundamentals.Model.Agenda.AgendaMeetingStatus.MeetingCreated
                     field = New UserInterface.Agenda.AgendaMeetingEditField(meeting)
                     title = Client.Label.GetLabel("@Agenda_NewMeeting")
+                Case Fundamentals.Enums.Job.AgendaAddFolder
+                    Dim folder As Fundamentals.Model.Agenda.Folder = Fundamentals.Model.Agenda.Folder.Create(provider)
+                    folder.ParentId = Id
+                    folder.ParentType = Type
+                    field = New UserInterface.Agenda.AgendaFolderEditField(folder)
+                    title = Client.Label.GetLabel("@General_NewFolder")
+                Case Fundamentals.Enums.Job.Agenda_FolderDelete
+                    Fundamentals.Model.Agenda.Folder.Delete(provider, Id)
+                    ReloadParentLevel(Me)
+                    Return DialogResult.OK
                 Case Fundamentals.Enums.Job.Agenda_CommitteeEdit
                     Dim committee As Fundamentals.Model.Agenda.Committee = Fundamentals.Model.Agenda.Committee.LoadById(provider, Id)
                     If committee Is Nothing Then Return DialogResult.Cancel
@@ -196,6 +207,40 @@ Namespace UserInterface.Agenda
             form.Controls.Add(saveButton)
             AddHandler saveButton.Click, Sub(sender As Object, e As EventArgs) form.SaveAndClose()
         End Sub
+    End Class
+
+    ''' <summary>The form of an agenda folder: its name.</summary>
+    Public Class AgendaFolderEditField
+        Inherits BaseClasses.GartaNiaObjectDocumentBase
+        Implements IAgendaEditField
+
+        Private ReadOnly _Folder As Fundamentals.Model.Agenda.Folder
+        Private ReadOnly _NameBox As New TextBox() With {.Dock = DockStyle.Top}
+
+        Public Sub New(folder As Fundamentals.Model.Agenda.Folder)
+            _Folder = folder
+            ObjectData = folder
+            Key = "AgendaFolder_" & If(folder.Id > 0, folder.Id.ToString(), Guid.NewGuid().ToString())
+            CommitteeEditField.AddFields(Me, {"@General_Name", _NameBox})
+            _NameBox.Text = folder.Name
+        End Sub
+
+        Public ReadOnly Property SavedId As Integer Implements IAgendaEditField.SavedId
+            Get
+                Return _Folder.Id
+            End Get
+        End Property
+
+        Public Overrides Function ValidateAndSave() As Boolean
+            Dim missing As Boolean = String.IsNullOrWhiteSpace(_NameBox.Text)
+            DocumentBaseErrorProvider.SetError(_NameBox, If(missing, Client.Label.GetLabel("@General_FieldIsMandatory"), String.Empty))
+            IsValidated = Not missing
+            If missing Then Return False
+            _Folder.Name = _NameBox.Text.Trim()
+            _Folder.Id = Fundamentals.Model.Agenda.Folder.Save(Provider, _Folder)
+            AfterSaveSuccess()
+            Return True
+        End Function
     End Class
 
     ''' <summary>
