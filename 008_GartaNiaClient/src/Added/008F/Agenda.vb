@@ -154,13 +154,36 @@ Namespace UserInterface.Agenda
         ReadOnly Property SavedId As Integer
     End Interface
 
-    ''' <summary>The form of a committee: its name, purpose and location.</summary>
-    Public Class CommitteeEditField
+    ''' <summary>
+    ''' An agenda form whose name is mandatory (without it the form says so); SaveObject saves the
+    ''' object under the name and gives its id.
+    ''' </summary>
+    Public MustInherit Class NamedAgendaEditField
         Inherits BaseClasses.GartaNiaObjectDocumentBase
         Implements IAgendaEditField
 
+        Protected ReadOnly _NameBox As New TextBox() With {.Dock = DockStyle.Top}
+
+        Public ReadOnly Property SavedId As Integer Implements IAgendaEditField.SavedId
+
+        Protected MustOverride Function SaveObject(name As String) As Integer
+
+        Public Overrides Function ValidateAndSave() As Boolean
+            Dim missing As Boolean = String.IsNullOrWhiteSpace(_NameBox.Text)
+            DocumentBaseErrorProvider.SetError(_NameBox, If(missing, Client.Label.GetLabel("@General_FieldIsMandatory"), String.Empty))
+            IsValidated = Not missing
+            If missing Then Return False
+            _SavedId = SaveObject(_NameBox.Text.Trim())
+            AfterSaveSuccess()
+            Return True
+        End Function
+    End Class
+
+    ''' <summary>The form of a committee: its name, purpose and location.</summary>
+    Public Class CommitteeEditField
+        Inherits NamedAgendaEditField
+
         Private ReadOnly _Committee As Fundamentals.Model.Agenda.Committee
-        Private ReadOnly _NameBox As New TextBox() With {.Dock = DockStyle.Top}
         Private ReadOnly _LocationBox As New TextBox() With {.Dock = DockStyle.Top}
         Private ReadOnly _PurposeBox As New TextBox() With {.Dock = DockStyle.Fill, .Multiline = True}
 
@@ -174,23 +197,12 @@ Namespace UserInterface.Agenda
             _PurposeBox.Text = committee.Purpose
         End Sub
 
-        Public ReadOnly Property SavedId As Integer Implements IAgendaEditField.SavedId
-            Get
-                Return _Committee.Id
-            End Get
-        End Property
-
-        Public Overrides Function ValidateAndSave() As Boolean
-            Dim missing As Boolean = String.IsNullOrWhiteSpace(_NameBox.Text)
-            DocumentBaseErrorProvider.SetError(_NameBox, If(missing, Client.Label.GetLabel("@General_FieldIsMandatory"), String.Empty))
-            IsValidated = Not missing
-            If missing Then Return False
-            _Committee.Name = _NameBox.Text.Trim()
+        Protected Overrides Function SaveObject(name As String) As Integer
+            _Committee.Name = name
             _Committee.Location = _LocationBox.Text.Trim()
             _Committee.Purpose = _PurposeBox.Text
             _Committee.Id = Fundamentals.Model.Agenda.Committee.Save(Provider, _Committee)
-            AfterSaveSuccess()
-            Return True
+            Return _Committee.Id
         End Function
 
         ''' <summary>
@@ -211,11 +223,9 @@ Namespace UserInterface.Agenda
 
     ''' <summary>The form of an agenda folder: its name.</summary>
     Public Class AgendaFolderEditField
-        Inherits BaseClasses.GartaNiaObjectDocumentBase
-        Implements IAgendaEditField
+        Inherits NamedAgendaEditField
 
         Private ReadOnly _Folder As Fundamentals.Model.Agenda.Folder
-        Private ReadOnly _NameBox As New TextBox() With {.Dock = DockStyle.Top}
 
         Public Sub New(folder As Fundamentals.Model.Agenda.Folder)
             _Folder = folder
@@ -225,21 +235,10 @@ Namespace UserInterface.Agenda
             _NameBox.Text = folder.Name
         End Sub
 
-        Public ReadOnly Property SavedId As Integer Implements IAgendaEditField.SavedId
-            Get
-                Return _Folder.Id
-            End Get
-        End Property
-
-        Public Overrides Function ValidateAndSave() As Boolean
-            Dim missing As Boolean = String.IsNullOrWhiteSpace(_NameBox.Text)
-            DocumentBaseErrorProvider.SetError(_NameBox, If(missing, Client.Label.GetLabel("@General_FieldIsMandatory"), String.Empty))
-            IsValidated = Not missing
-            If missing Then Return False
-            _Folder.Name = _NameBox.Text.Trim()
+        Protected Overrides Function SaveObject(name As String) As Integer
+            _Folder.Name = name
             _Folder.Id = Fundamentals.Model.Agenda.Folder.Save(Provider, _Folder)
-            AfterSaveSuccess()
-            Return True
+            Return _Folder.Id
         End Function
     End Class
 
