@@ -268,6 +268,11 @@ Partial Public Class JobHandler
                  "FavouriteContent_Save", "FavouriteFolder_Save", "FavouriteFolder_LoadById", "FavouriteFolder_Delete"
                 Return RunShortcutsJob(name, p, caller)
 
+            ' ---- the other tabs' further jobs: meeting stages, agenda folders, deleting agenda objects, republishing (JobHandler.Tabs.vb) ----
+            Case "Agenda_MeetingSaveStatus", "Agenda_MeetingDelete", "Agenda_CommitteeDelete", "ExternalPublishedElement_Republish",
+                 "Agenda_FolderSave", "Agenda_FolderLoadById", "Agenda_FolderDelete"
+                Return RunTabsJob(name, p, caller)
+
             ' ---- what the user may do on a record (JobHandler.Permission.vb) ----
             Case "LoadPermission", "HasPermission"
                 Return RunPermissionJob(name, p, caller)

@@ -8,9 +8,12 @@ Namespace ActionModel
 
         ''' <summary>
         ''' AgendaAddCommittee makes a committee under the node Id/Type (the agenda root or a
-        ''' folder); CMD_CREATE_MEETING a meeting of the committee selected in the agenda tree.
-        ''' OK when the form saved; ActionId then holds the new id and the tree and the explorer
-        ''' show it.
+        ''' folder); CMD_CREATE_MEETING a meeting of the committee selected in the agenda tree; the
+        ''' AgendaAddFolder a folder there; the properties jobs open the committee or meeting Id in
+        ''' its form, the delete jobs delete it (and a folder);
+        ''' the lock, unlock, start and end buttons move the meeting Id on to their stage. OK when
+        ''' the form saved or the job was done; ActionId then holds the id and the tree and the
+        ''' explorer show it.
         ''' </summary>
         Protected Overrides Function ExecuteJob() As DialogResult
             Dim provider As Fundamentals.Model.Provider = Common.MyApplication.Provider
@@ -31,11 +34,83 @@ Namespace ActionModel
                     meeting.Status = Fundamentals.Model.Agenda.AgendaMeetingStatus.MeetingCreated
                     field = New UserInterface.Agenda.AgendaMeetingEditField(meeting)
                     title = Client.Label.GetLabel("@Agenda_NewMeeting")
+                Case Fundamentals.Enums.Job.AgendaAddFolder
+                    Dim folder As Fundamentals.Model.Agenda.Folder = Fundamentals.Model.Agenda.Folder.Create(provider)
+                    folder.ParentId = Id
+                    folder.ParentType = Type
+                    field = New UserInterface.Agenda.AgendaFolderEditField(folder)
+                    title = Client.Label.GetLabel("@General_NewFolder")
+                Case Fundamentals.Enums.Job.Agenda_FolderDelete
+                    Fundamentals.Model.Agenda.Folder.Delete(provider, Id)
+                    ReloadParentLevel(Me)
+                    Return DialogResult.OK
+                Case Fundamentals.Enums.Job.Agenda_CommitteeEdit
+                    Dim committee As Fundamentals.Model.Agenda.Committee = Fundamentals.Model.Agenda.Committee.LoadById(provider, Id)
+                    If committee Is Nothing Then Return DialogResult.Cancel
+                    Using edit As New UserInterface.Agenda.CommitteeEditField(committee)
+                        Dim result As DialogResult = CommonFunctions.OpenGartaniaObjectDocument(edit.Key, edit, Client.Label.GetLabel("@General_Properties"))
+                        If result = DialogResult.OK Then
+                            ActionId = Id
+                            ReloadParentLevel(Me)
+                        End If
+                        Return result
+                    End Using
+                Case Fundamentals.Enums.Job.Agenda_CommitteeDelete
+                    Fundamentals.Model.Agenda.Committee.Delete(provider, Id)
+                    ReloadParentLevel(Me)
+                    Return DialogResult.OK
+                Case Fundamentals.Enums.Job.Agenda_MeetingOpenProperties, Fundamentals.Enums.Job.CMD_MEETING_SHOW_DETAILS
+                    Dim meeting As Fundamentals.Model.Agenda.AgendaMeeting = Fundamentals.Model.Agenda.AgendaMeeting.LoadById(provider, Id, False)
+                    If meeting Is Nothing Then Return DialogResult.Cancel
+                    field = New UserInterface.Agenda.AgendaMeetingEditField(meeting)
+                    title = Client.Label.GetLabel("@General_Properties")
+                Case Fundamentals.Enums.Job.Agenda_MeetingDelete
+                    Fundamentals.Model.Agenda.AgendaMeeting.Delete(provider, Id)
+                    Return Refresh(Me, reloadTree:=True)
+                Case Fundamentals.Enums.Job.CMD_MEETING_LOCK_AGENDA, Fundamentals.Enums.Job.CMD_MEETING_UNLOCK_APPENDIX
+                    Return SaveStatus(Me, Fundamentals.Model.Agenda.AgendaMeetingStatus.AgendaLocked)
+                Case Fundamentals.Enums.Job.CMD_MEETING_UNLOCK_AGENDA
+                    Return SaveStatus(Me, Fundamentals.Model.Agenda.AgendaMeetingStatus.MeetingCreated)
+                Case Fundamentals.Enums.Job.CMD_MEETING_LOCK_APPENDIX
+                    Return SaveStatus(Me, Fundamentals.Model.Agenda.AgendaMeetingStatus.AppendixLocked)
+                Case Fundamentals.Enums.Job.CMD_MEETING_START_MEETING
+                    Return SaveStatus(Me, Fundamentals.Model.Agenda.AgendaMeetingStatus.MeetingStarted)
+                Case Fundamentals.Enums.Job.CMD_MEETING_END_MEETING, Fundamentals.Enums.Job.CMD_MEETING_UNLOCK_MINUTES
+                    Return SaveStatus(Me, Fundamentals.Model.Agenda.AgendaMeetingStatus.MeetingEnded)
+                Case Fundamentals.Enums.Job.CMD_MEETING_LOCK_MINUTES
+                    Return SaveStatus(Me, Fundamentals.Model.Agenda.AgendaMeetingStatus.MinutesLocked)
                 Case Else
                     Return DialogResult.Cancel
             End Select
             Return ShowAndRefresh(Me, field, title)
         End Function
+
+        ''' <summary>The meeting action.Id moves on to the stage status (its lock, start and end buttons).</summary>
+        Private Shared Function SaveStatus(action As ActionBase, status As Fundamentals.Model.Agenda.AgendaMeetingStatus) As DialogResult
+            If action.Id <= 0 Then Return DialogResult.Cancel
+            Fundamentals.Model.Agenda.AgendaMeeting.SaveStatus(Common.MyApplication.Provider, action.Id, status)
+            action.ActionId = action.Id
+            Return Refresh(action, reloadTree:=False)
+        End Function
+
+        ''' <summary>The explorer (and, with reloadTree, the selected tree node's children) show the agenda anew; OK.</summary>
+        Private Shared Function Refresh(action As ActionBase, reloadTree As Boolean) As DialogResult
+            Dim tree As UI.GartaniaTreeView.GartaniaTreeView = TryCast(action.Tree, UI.GartaniaTreeView.GartaniaTreeView)
+            If reloadTree AndAlso tree IsNot Nothing AndAlso tree.SelectedNode IsNot Nothing Then tree.LoadChildNodes(tree.SelectedNode)
+            Dim agendaExplorer As UserInterface.AgendaExplorer = TryCast(action.Explorer, UserInterface.AgendaExplorer)
+            If agendaExplorer IsNot Nothing Then agendaExplorer.RefreshItem(action.ActionId, Fundamentals.Enums.NodeType.AgendaMeeting, action.ActionId > 0)
+            Return DialogResult.OK
+        End Function
+
+        ''' <summary>The tree shows the level of the selected node (a committee renamed or deleted) anew, its parent selected.</summary>
+        Private Shared Sub ReloadParentLevel(action As ActionBase)
+            Dim tree As UI.GartaniaTreeView.GartaniaTreeView = TryCast(action.Tree, UI.GartaniaTreeView.GartaniaTreeView)
+            If tree Is Nothing OrElse tree.SelectedNode Is Nothing OrElse tree.SelectedNode.Parent Is Nothing Then Return
+            Dim parent As DevComponents.AdvTree.Node = tree.SelectedNode.Parent
+            tree.SelectedNode = parent
+            tree.LoadChildNodes(parent)
+            parent.Expand()
+        End Sub
 
         ''' <summary>
         ''' A new agenda item of the meeting action.Id (the agenda item job of the agenda ribbon,
@@ -79,13 +154,36 @@ Namespace UserInterface.Agenda
         ReadOnly Property SavedId As Integer
     End Interface
 
-    ''' <summary>The form of a committee: its name, purpose and location.</summary>
-    Public Class CommitteeEditField
+    ''' <summary>
+    ''' An agenda form whose name is mandatory (without it the form says so); SaveObject saves the
+    ''' object under the name and gives its id.
+    ''' </summary>
+    Public MustInherit Class NamedAgendaEditField
         Inherits BaseClasses.GartaNiaObjectDocumentBase
         Implements IAgendaEditField
 
+        Protected ReadOnly _NameBox As New TextBox() With {.Dock = DockStyle.Top}
+
+        Public ReadOnly Property SavedId As Integer Implements IAgendaEditField.SavedId
+
+        Protected MustOverride Function SaveObject(name As String) As Integer
+
+        Public Overrides Function ValidateAndSave() As Boolean
+            Dim missing As Boolean = String.IsNullOrWhiteSpace(_NameBox.Text)
+            DocumentBaseErrorProvider.SetError(_NameBox, If(missing, Client.Label.GetLabel("@General_FieldIsMandatory"), String.Empty))
+            IsValidated = Not missing
+            If missing Then Return False
+            _SavedId = SaveObject(_NameBox.Text.Trim())
+            AfterSaveSuccess()
+            Return True
+        End Function
+    End Class
+
+    ''' <summary>The form of a committee: its name, purpose and location.</summary>
+    Public Class CommitteeEditField
+        Inherits NamedAgendaEditField
+
         Private ReadOnly _Committee As Fundamentals.Model.Agenda.Committee
-        Private ReadOnly _NameBox As New TextBox() With {.Dock = DockStyle.Top}
         Private ReadOnly _LocationBox As New TextBox() With {.Dock = DockStyle.Top}
         Private ReadOnly _PurposeBox As New TextBox() With {.Dock = DockStyle.Fill, .Multiline = True}
 
@@ -99,23 +197,12 @@ Namespace UserInterface.Agenda
             _PurposeBox.Text = committee.Purpose
         End Sub
 
-        Public ReadOnly Property SavedId As Integer Implements IAgendaEditField.SavedId
-            Get
-                Return _Committee.Id
-            End Get
-        End Property
-
-        Public Overrides Function ValidateAndSave() As Boolean
-            Dim missing As Boolean = String.IsNullOrWhiteSpace(_NameBox.Text)
-            DocumentBaseErrorProvider.SetError(_NameBox, If(missing, Client.Label.GetLabel("@General_FieldIsMandatory"), String.Empty))
-            IsValidated = Not missing
-            If missing Then Return False
-            _Committee.Name = _NameBox.Text.Trim()
+        Protected Overrides Function SaveObject(name As String) As Integer
+            _Committee.Name = name
             _Committee.Location = _LocationBox.Text.Trim()
             _Committee.Purpose = _PurposeBox.Text
             _Committee.Id = Fundamentals.Model.Agenda.Committee.Save(Provider, _Committee)
-            AfterSaveSuccess()
-            Return True
+            Return _Committee.Id
         End Function
 
         ''' <summary>
@@ -132,6 +219,27 @@ Namespace UserInterface.Agenda
             form.Controls.Add(saveButton)
             AddHandler saveButton.Click, Sub(sender As Object, e As EventArgs) form.SaveAndClose()
         End Sub
+    End Class
+
+    ''' <summary>The form of an agenda folder: its name.</summary>
+    Public Class AgendaFolderEditField
+        Inherits NamedAgendaEditField
+
+        Private ReadOnly _Folder As Fundamentals.Model.Agenda.Folder
+
+        Public Sub New(folder As Fundamentals.Model.Agenda.Folder)
+            _Folder = folder
+            ObjectData = folder
+            Key = "AgendaFolder_" & If(folder.Id > 0, folder.Id.ToString(), Guid.NewGuid().ToString())
+            CommitteeEditField.AddFields(Me, {"@General_Name", _NameBox})
+            _NameBox.Text = folder.Name
+        End Sub
+
+        Protected Overrides Function SaveObject(name As String) As Integer
+            _Folder.Name = name
+            _Folder.Id = Fundamentals.Model.Agenda.Folder.Save(Provider, _Folder)
+            Return _Folder.Id
+        End Function
     End Class
 
     ''' <summary>
