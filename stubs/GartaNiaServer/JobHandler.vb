@@ -256,6 +256,11 @@ Partial Public Class JobHandler
                  "GetIsDocumentDeleted", "LoadAllDocumentStatus", "SaveCheckOutInfo"
                 Return RunAddinJob(name, p, caller)
 
+            ' ---- moves, copies, OU folders and units, documents from templates (JobHandler.Move.vb) ----
+            Case "WebServiceDocumentMove", "ExecuteMoveFile", "FileFolder_Move", "MoveOUFolder", "WebServiceCopy", "SaveOUFolder", "OrganizationalUnitFolder_InUse", "DeleteOUFolder",
+                 "OrganizationalUnitDelete", "LoadAllRelatedTemplates", "CreateDocumentFromTemplateServer"
+                Return RunMoveJob(name, p, caller)
+
             ' ---- what the user may do on a record (JobHandler.Permission.vb) ----
             Case "LoadPermission", "HasPermission"
                 Return RunPermissionJob(name, p, caller)

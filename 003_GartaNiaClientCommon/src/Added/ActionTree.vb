@@ -24,6 +24,14 @@ Namespace Global.GartaNia.Client.ActionModel
             End If
         End Sub
 
+        ''' <summary>Loads anew the children of the parent of the loaded tree node of the object id/nodeType (after it was renamed).</summary>
+        Public Shared Sub RefreshParentOf(tree As System.Windows.Forms.Control, id As Integer, nodeType As Global.GartaNia.Fundamentals.Enums.NodeType)
+            Dim advTree As DevComponents.AdvTree.AdvTree = TryCast(tree, DevComponents.AdvTree.AdvTree)
+            Dim node As DevComponents.AdvTree.Node = If(advTree Is Nothing, Nothing, FindLoaded(advTree.Nodes, id, nodeType))
+            Dim parent As Global.GartaNia.Fundamentals.Model.Nodes.NodeBase = If(node Is Nothing OrElse node.Parent Is Nothing, Nothing, TryCast(node.Parent.Tag, Global.GartaNia.Fundamentals.Model.Nodes.NodeBase))
+            If parent IsNot Nothing Then RefreshChildren(tree, parent.Id, parent.NodeType)
+        End Sub
+
         ''' <summary>The loaded tree node (at any depth) of the object id/nodeType; Nothing when none is loaded.</summary>
         Public Shared Function FindLoaded(nodes As DevComponents.AdvTree.NodeCollection, id As Integer, nodeType As Global.GartaNia.Fundamentals.Enums.NodeType) As DevComponents.AdvTree.Node
             For Each node As DevComponents.AdvTree.Node In nodes

@@ -6,7 +6,8 @@
 Namespace Global.GartaNia.Client.ActionModel
     ''' <summary>
     ''' The file jobs: NewFile asks for the file type (NewFileDialog), opens the new file's form
-    ''' under the node Id/Type and leaves the saved file's id in ActionId.
+    ''' under the node Id/Type and leaves the saved file's id in ActionId; FileAction opens the form
+    ''' of the file Id (its properties: its title, number and description).
     ''' </summary>
     Partial Public Class FileAction
         Inherits ActionBase
@@ -17,6 +18,7 @@ Namespace Global.GartaNia.Client.ActionModel
         End Function
 
         Protected Overrides Function ExecuteJob() As System.Windows.Forms.DialogResult
+            If Job = Global.GartaNia.Fundamentals.Enums.Job.FileAction Then Return EditProperties()
             If Job <> Global.GartaNia.Fundamentals.Enums.Job.NewFile AndAlso Job <> Global.GartaNia.Fundamentals.Enums.Job.FileCreate Then Return System.Windows.Forms.DialogResult.Cancel
             Dim provider As Global.GartaNia.Fundamentals.Model.Provider = Global.GartaNia.Client.Common.MyApplication.Provider
             Using dialog As New Global.GartaNia.Client.UI.Forms.File.NewFileDialog(Id, Type)
@@ -39,11 +41,29 @@ Namespace Global.GartaNia.Client.ActionModel
                 Return result
             End Using
         End Function
+
+        ''' <summary>The form of the file Id on its file type's design form; saved, its node shows the new title.</summary>
+        Private Function EditProperties() As System.Windows.Forms.DialogResult
+            Dim provider As Global.GartaNia.Fundamentals.Model.Provider = Global.GartaNia.Client.Common.MyApplication.Provider
+            Dim file As Global.GartaNia.Fundamentals.Model.File = If(CurrentFile, Global.GartaNia.Fundamentals.Model.File.LoadById(provider, Id))
+            If file Is Nothing Then Return System.Windows.Forms.DialogResult.Cancel
+            Dim fileType As Global.GartaNia.Fundamentals.Model.FileType = Global.GartaNia.Fundamentals.Model.FileType.LoadById(provider, file.TypeId)
+            Dim form As Global.GartaNia.Fundamentals.Model.MetaForms.Form = If(fileType Is Nothing, Nothing, Global.GartaNia.Functions.MetaFormCache.MetaForm(provider, fileType.DesignId))
+            Using design As Global.GartaNia.Client.UserInterface.Designer.FileFormDesign = GetDesign(form, file, Global.GartaNia.Client.UserInterface.Designer.NewModelFormDesignBase.OpenFormMode.Edit)
+                Dim result As System.Windows.Forms.DialogResult = Global.GartaNia.Client.CommonFunctions.OpenGartaniaObjectDocument(design.Key, design, Global.GartaNia.Client.Label.GetLabel("@General_File"))
+                If result = System.Windows.Forms.DialogResult.OK Then
+                    ActionId = file.Id
+                    ActionTree.RefreshParentOf(Tree, file.Id, Global.GartaNia.Fundamentals.Enums.NodeType.File)
+                End If
+                Return result
+            End Using
+        End Function
     End Class
 
     ''' <summary>
     ''' The file folder jobs: NewFileFolder opens a new folder's form under the node Id/Type and
-    ''' leaves the saved folder in CurrentFileFolder (and its id in ActionId).
+    ''' leaves the saved folder in CurrentFileFolder (and its id in ActionId); FileFolderAction opens
+    ''' the form of the folder Id (its properties: its name and description).
     ''' </summary>
     Partial Public Class FileFolderAction
         Inherits ActionBase
@@ -51,16 +71,23 @@ Namespace Global.GartaNia.Client.ActionModel
         Public Property CurrentFileFolder As Global.GartaNia.Fundamentals.Model.FileFolder
 
         Protected Overrides Function ExecuteJob() As System.Windows.Forms.DialogResult
-            If Job <> Global.GartaNia.Fundamentals.Enums.Job.NewFileFolder AndAlso Job <> Global.GartaNia.Fundamentals.Enums.Job.FileFolderCreate Then Return System.Windows.Forms.DialogResult.Cancel
-            Dim folder As Global.GartaNia.Fundamentals.Model.FileFolder = Global.GartaNia.Fundamentals.Model.FileFolder.Create(Global.GartaNia.Client.Common.MyApplication.Provider)
-            folder.ParentId = Id
-            folder.ParentType = Type
+            Dim folder As Global.GartaNia.Fundamentals.Model.FileFolder
+            If Job = Global.GartaNia.Fundamentals.Enums.Job.FileFolderAction Then
+                folder = Global.GartaNia.Fundamentals.Model.FileFolder.LoadById(Global.GartaNia.Client.Common.MyApplication.Provider, Id)
+                If folder Is Nothing Then Return System.Windows.Forms.DialogResult.Cancel
+            ElseIf Job = Global.GartaNia.Fundamentals.Enums.Job.NewFileFolder OrElse Job = Global.GartaNia.Fundamentals.Enums.Job.FileFolderCreate Then
+                folder = Global.GartaNia.Fundamentals.Model.FileFolder.Create(Global.GartaNia.Client.Common.MyApplication.Provider)
+                folder.ParentId = Id
+                folder.ParentType = Type
+            Else
+                Return System.Windows.Forms.DialogResult.Cancel
+            End If
             Using editField As New Global.GartaNia.Client.UserInterface.FileFolder.FileFolderEditField(folder, Nothing)
                 Dim result As System.Windows.Forms.DialogResult = Global.GartaNia.Client.CommonFunctions.OpenGartaniaObjectDocument("FileFolder_New", editField, Global.GartaNia.Client.Label.GetLabel("@FileFolder"))
                 If result = System.Windows.Forms.DialogResult.OK Then
                     CurrentFileFolder = editField.FileFolder
                     ActionId = editField.FileFolder.Id
-                    ActionTree.RefreshChildren(Tree, Id, Type)
+                    ActionTree.RefreshChildren(Tree, folder.ParentId, folder.ParentType)
                 End If
                 Return result
             End Using

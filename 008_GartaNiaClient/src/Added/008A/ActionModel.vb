@@ -229,12 +229,12 @@ Namespace ActionModel
     End Class
 
     ''' <summary>Copies, cuts and pastes nodes through the clipboard.</summary>
-    Public Class ClipboardAction
+    Partial Public Class ClipboardAction
         Inherits ActionBase
     End Class
 
     ''' <summary>Copy, cut and paste of the selected items.</summary>
-    Public Class CopyCutPasteAction
+    Partial Public Class CopyCutPasteAction
         Inherits ActionBase
     End Class
 
@@ -294,7 +294,7 @@ Namespace ActionModel
     End Class
 
     ''' <summary>The OU folder jobs.</summary>
-    Public Class OUFolderAction
+    Partial Public Class OUFolderAction
         Inherits ActionBase
     End Class
 
@@ -304,7 +304,7 @@ Namespace ActionModel
     End Class
 
     ''' <summary>The OU jobs.</summary>
-    Public Class OUAction
+    Partial Public Class OUAction
         Inherits ActionBase
     End Class
 

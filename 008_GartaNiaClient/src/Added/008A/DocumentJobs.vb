@@ -17,8 +17,10 @@ Namespace ActionModel
             Select Case Job
                 Case Fundamentals.Enums.Job.CreateDocumentConfirm
                     result = CreateFromLocalFiles()
-                Case Fundamentals.Enums.Job.DocumentCreateScratch
+                Case Fundamentals.Enums.Job.DocumentCreateScratch, Fundamentals.Enums.Job.RegisterDocumentToFileFromGallery
                     result = CreateRegistration()
+                Case Fundamentals.Enums.Job.CreateDocumentFromTemplate, Fundamentals.Enums.Job.CreateNewTemplateDocument
+                    result = CreateFromTemplate()
                 Case Fundamentals.Enums.Job.OU_Document_ShowActiveVersion, Fundamentals.Enums.Job.OU_Document_ShowSpecDocumentVersion
                     result = OpenActiveVersion()
                 Case Fundamentals.Enums.Job.OU_Document_CheckOut
@@ -68,11 +70,17 @@ Namespace ActionModel
         ''' document's form); each file is uploaded and the document made from it as published.
         ''' </summary>
         Private Function CreateFromLocalFiles() As DialogResult
-            Dim fileNames As String()
             Using dialog As New OpenFileDialog() With {.Multiselect = True, .Title = Label.GetLabel("@General_SelectFiles")}
                 If dialog.ShowDialog(OwnerForm) <> DialogResult.OK Then Return DialogResult.Cancel
-                fileNames = dialog.FileNames
+                Return CreateFromFiles(dialog.FileNames)
             End Using
+        End Function
+
+        ''' <summary>
+        ''' Each of the local files becomes a document in the file or folder Id/Type, after the user
+        ''' has confirmed its properties; OK when any was made (the last one's id in ActionId).
+        ''' </summary>
+        Friend Function CreateFromFiles(fileNames As IEnumerable(Of String)) As DialogResult
             Dim result As DialogResult = DialogResult.Cancel
             For Each fileName As String In fileNames
                 Dim document As Fundamentals.Model.Document = NewDocument(IO.Path.GetFileNameWithoutExtension(fileName), IO.Path.GetExtension(fileName))
@@ -87,6 +95,35 @@ Namespace ActionModel
             Next
             If result = DialogResult.OK Then ShowResult(Id, Type)
             Return result
+        End Function
+
+        ''' <summary>
+        ''' Job.CreateDocumentFromTemplate (or CreateNewTemplateDocument, a template of the file
+        ''' type's gallery) in the file or folder Id/Type: the template ActionId, or the one the user
+        ''' picks where none is given, becomes a new document with the properties the user confirms
+        ''' in the new document's form; its content is fetched to the check-out folder and opened.
+        ''' </summary>
+        Private Function CreateFromTemplate() As DialogResult
+            Dim templateId As Integer = ActionId
+            If templateId <= 0 Then
+                Using picker As New UserInterface.Workflow.TemplateSelectForm()
+                    If picker.ShowDialog(OwnerForm) <> DialogResult.OK OrElse picker.LoadedItem Is Nothing Then Return DialogResult.Cancel
+                    templateId = picker.LoadedItem.ValueMember
+                End Using
+            End If
+            Dim template As Fundamentals.Model.Document = Fundamentals.Model.Document.LoadById(Provider, templateId)
+            If template Is Nothing Then Return DialogResult.Cancel
+            Dim document As Fundamentals.Model.Document = NewDocument(template.Title, template.Extension)
+            document.DocumentTypeId = template.DocumentTypeId
+            document.TemplateId = template.Id
+            If CommonDocumentAction.Document_Edit(document, OwnerForm, 0, True, False, Nothing, False, False) <> DialogResult.OK Then Return DialogResult.Cancel
+            Dim created As Fundamentals.Model.Document = Fundamentals.Model.Document.CreateDocumentFromTemplate(document, Nothing, Nothing, Nothing, Provider, 0, Fundamentals.Enums.TableId.None,
+                Globalization.CultureInfo.CurrentUICulture.Name, String.Empty, Fundamentals.Model.Part.Part.CopyPartsFromDocumentToParentFile.NoCopy)
+            If created Is Nothing Then Return DialogResult.Cancel
+            ActionId = created.Id
+            ShowResult(Id, Type)
+            If IO.File.Exists(created.CheckOutPath) Then OpenWithProgram(created.CheckOutPath)
+            Return DialogResult.OK
         End Function
 
         ''' <summary>A new document of the default document type in the file or folder Id/Type.</summary>
@@ -108,6 +145,8 @@ Namespace ActionModel
         ''' </summary>
         Private Function CreateRegistration() As DialogResult
             Dim document As Fundamentals.Model.Document = NewDocument(String.Empty, String.Empty)
+            ' A type of the file type's gallery (RegisterDocumentToFileFromGallery) comes in ActionId.
+            If Job = Fundamentals.Enums.Job.RegisterDocumentToFileFromGallery Then document.DocumentTypeId = ActionId
             If CommonDocumentAction.Document_Edit(document, OwnerForm, 0, True, False, Nothing, False, False) <> DialogResult.OK Then Return DialogResult.Cancel
             If document.Save(False, False, False) = -1 Then Return DialogResult.Cancel
             ActionId = document.Id

@@ -261,7 +261,8 @@ Partial Public Class GartaNiaExplorer
             ' apart.
             Case Fundamentals.Enums.Job.FileFolderCreate, Fundamentals.Enums.Job.MailExplorerFolderCreate, Fundamentals.Enums.Job.FileExplorerFolderCreate, Fundamentals.Enums.Job.FileCreateAgenda_folder, Fundamentals.Enums.Job.MediaExplorerFolderCreate
                 actionBase = New Client.ActionModel.FileFolderAction
-            Case Fundamentals.Enums.Job.CreateDocumentFromTemplate, Fundamentals.Enums.Job.CreateDocumentConfirm, Fundamentals.Enums.Job.DocumentCreateScratch, Fundamentals.Enums.Job.ReplaceWithNewVersion, Fundamentals.Enums.Job.Create_Document_EMail, Fundamentals.Enums.Job.Create_Agenda_Item, Fundamentals.Enums.Job.CreateDocumentBlockLayoutOffice, Fundamentals.Enums.Job.CreateDocumentLetterMergeDocument, Fundamentals.Enums.Job.CreateDocumentImportPDF, Fundamentals.Enums.Job.CreateLinkedDocument
+            Case Fundamentals.Enums.Job.CreateDocumentFromTemplate, Fundamentals.Enums.Job.CreateDocumentConfirm, Fundamentals.Enums.Job.DocumentCreateScratch, Fundamentals.Enums.Job.ReplaceWithNewVersion, Fundamentals.Enums.Job.Create_Document_EMail, Fundamentals.Enums.Job.Create_Agenda_Item, Fundamentals.Enums.Job.CreateDocumentBlockLayoutOffice, Fundamentals.Enums.Job.CreateDocumentLetterMergeDocument, Fundamentals.Enums.Job.CreateDocumentImportPDF, Fundamentals.Enums.Job.CreateLinkedDocument,
+                 Fundamentals.Enums.Job.CreateNewTemplateDocument, Fundamentals.Enums.Job.RegisterDocumentToFileFromGallery
                 actionBase = New Client.ActionModel.DocumentAction(Nothing)
             Case Fundamentals.Enums.Job.CreateFormFolder
                 actionBase = New Client.ActionModel.FormFolderAction
@@ -347,7 +348,7 @@ Partial Public Class GartaNiaExplorer
         End If
         Dim node As Fundamentals.Model.Nodes.NodeBase = TryCast(OUTree.SelectedNode.Tag, Fundamentals.Model.Nodes.NodeBase)
         ' Organisation and OU nodes get an OU folder. All other nodes get a file folder.
-        If node.NodeType = NodeType.organisation_org OrElse node.NodeType = NodeType.file_ou Then
+        If node.NodeType = NodeType.organisation_org OrElse node.NodeType = NodeType.file_ou OrElse node.NodeType = NodeType.OU OrElse node.NodeType = NodeType.OUFolder Then
             CreateNewOrganizationItem(node, Fundamentals.Enums.Job.OuFolderCreate, CurrentExplorer)
         Else
             CreateNewOrganizationItem(node, Fundamentals.Enums.Job.FileFolderCreate, CurrentExplorer)
