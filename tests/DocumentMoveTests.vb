@@ -77,9 +77,9 @@ Public Class DocumentMoveTests
 
     <Fact>
     Public Sub DragAndDrop_OfADocumentOntoAFileOfTheTreeMovesIt()
-        Assert.Contains("document dropped: documents of 2026-0002 Accounts 2025: Balance sheet, Floor plan", _Run.Output)
+        Assert.Contains("document dropped: documents of 2026-0002 Accounts 2025: Floor plan, Balance sheet", _Run.Output)
         Assert.Equal(Tuple.Create("101", "101"), Tuple.Create(CStr(_Run.Record("Document", "1001").Attribute("parentId")), CStr(_Run.Record("Document", "1001").Attribute("fileId"))))
-        Assert.Contains("again: documents of 2026-0002 Accounts 2025: Balance sheet, Floor plan", _Run.Again)
+        Assert.Contains("again: documents of 2026-0002 Accounts 2025: Floor plan, Balance sheet", _Run.Again)
     End Sub
 End Class
 
@@ -186,7 +186,8 @@ Public Module DocumentMoveTry
                            Dim tree = DocumentJobsTry.Tree(explorer)
                            Dim target = tree.Nodes.Cast(Of DevComponents.AdvTree.Node)().SelectMany(AddressOf AllNodes).First(Function(n) n.Text = "2026-0002 Accounts 2025")
                            Dim place = tree.PointToScreen(New Drawing.Point(target.Bounds.Left + 5, target.Bounds.Top + target.Bounds.Height \ 2))
-                           explorer.GetType().GetMethod("Controls_DragDrop", Flags).Invoke(explorer, {tree, New DragEventArgs(CType(data, IDataObject), 0, place.X, place.Y, DragDropEffects.Copy Or DragDropEffects.Move, DragDropEffects.Copy)})
+                           Dim drop As New DragEventArgs(CType(data, IDataObject), 0, place.X, place.Y, DragDropEffects.Copy Or DragDropEffects.Move, DragDropEffects.Copy)
+                           explorer.BeginInvoke(New MethodInvoker(Sub() explorer.GetType().GetMethod("Controls_DragDrop", Flags).Invoke(explorer, {tree, drop})))
                        End Sub)
         DocumentJobsTry.SelectNode(explorer, "Example Ltd", "Legal", "Contracts", "2026-0002 Accounts 2025")
         Console.WriteLine("document dropped: " & DocumentJobsTry.WaitForText(Function() DocumentJobsTry.GridItems(explorer), "Floor plan"))

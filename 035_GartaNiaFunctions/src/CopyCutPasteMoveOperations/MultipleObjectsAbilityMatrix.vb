@@ -83,9 +83,9 @@ Public MustInherit Class MultipleObjectsAbilityMatrix
       Case NodeType.EmailFolder : Return ObjectIdentType.EmailFolder
       Case NodeType.ActivityFolder : Return ObjectIdentType.AgendaFolder
       Case NodeType.WorkflowFolder : Return ObjectIdentType.WorkflowFolder
-      Case NodeType.ObjectUnitFolder : Return ObjectIdentType.OUFolder
-      Case NodeType.ObjectUnit : Return ObjectIdentType.OU
-      Case NodeType.DocumentObject : Return ObjectIdentType.Document
+      Case NodeType.ObjectUnitFolder, NodeType.OUFolder : Return ObjectIdentType.OUFolder
+      Case NodeType.ObjectUnit, NodeType.OU : Return ObjectIdentType.OU
+      Case NodeType.DocumentObject, NodeType.Document : Return ObjectIdentType.Document
       Case NodeType.DocumentShortCut : Return ObjectIdentType.DocumentShortCut
       Case NodeType.TemplateFolder : Return ObjectIdentType.TemplateFolder
       Case NodeType.TemplateMailFolder : Return ObjectIdentType.TemplateMailFolder

@@ -76,7 +76,7 @@ Namespace ActionModel
             If Global.GartaNia.Functions.CopyCutPasteMoveOperations.CopyCutPasteCache.CommandType = Fundamentals.Enums.CopyCutPasteCommandType.Cut Then
                 Dim reason As Global.GartaNia.Functions.MoveRejectReason
                 If Not ItemMoveHelper.CanMove(target, nodes, Fundamentals.Enums.OfflineState.Undefined, False, reason, True) Then
-                    Common.MyApplication.MsgBox(Label.GetLabel("@General_CannotMoveItem") & "DEBUG " & reason.ToString() & String.Join(",", nodes.Select(Function(n) n.Name & "/" & n.NodeType.ToString())) & " -> " & target.Name & "/" & target.NodeType.ToString(), MsgBoxStyle.Exclamation, Label.GetLabel("@General_GartaNia"), owner)
+                    Common.MyApplication.MsgBox(Label.GetLabel("@General_CannotMoveItem"), MsgBoxStyle.Exclamation, Label.GetLabel("@General_GartaNia"), owner)
                     Return DialogResult.Cancel
                 End If
                 If Not ItemMoveHelper.MultipleMove(target, nodes, Fundamentals.Enums.OfflineState.Undefined, False, owner, Nothing).Contains(DialogResult.OK) Then Return DialogResult.Cancel

@@ -301,7 +301,7 @@ Public NotInheritable Class ItemMoveHelper
     Friend Shared Sub MoveNode(node As NodeBase, destination As NodeBase, offlineState As OfflineState)
         Select Case node.NodeType
             Case NodeType.Document
-                Fundamentals.Model.Document.Move(Provider, node.Id, destination.Id, destination.NodeType, String.Empty, String.Empty, ActionType.NotDefined,
+                Fundamentals.Model.Document.Move(Provider, node.Id, destination.Id, destination.NodeType, String.Empty, String.Empty, ActionType.Unknown,
                                                  Globalization.CultureInfo.CurrentCulture.Name, offlineState, EmailGroupType.Undefined)
             Case NodeType.DocumentShortcut
                 Fundamentals.Model.Shortcut.Shortcut.Move(Provider, node.Id, destination.Id, destination.NodeType)
