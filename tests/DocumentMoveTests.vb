@@ -76,6 +76,13 @@ Public Class DocumentMoveTests
     End Sub
 
     <Fact>
+    Public Sub CopyAndPaste_OfADocumentCopiesItWithItsContentIntoTheFile()
+        Assert.Contains("document copied: documents of 2026-0002 Accounts 2025: Floor plan, Balance sheet, Lease agreement", _Run.Output)
+        Dim copy = XDocument.Load(_Run.Data).Root.Element("records").Elements("Document").Single(Function(d) CStr(d.Attribute("title")) = "Lease agreement" AndAlso CStr(d.Attribute("parentId")) = "101")
+        Assert.Equal(Tuple.Create("101", "100"), Tuple.Create(CStr(copy.Attribute("fileId")), CStr(_Run.Record("Document", "1000").Attribute("parentId"))))
+    End Sub
+
+    <Fact>
     Public Sub DragAndDrop_OfADocumentOntoAFileOfTheTreeMovesIt()
         Assert.Contains("document dropped: documents of 2026-0002 Accounts 2025: Floor plan, Balance sheet", _Run.Output)
         Assert.Equal(Tuple.Create("101", "101"), Tuple.Create(CStr(_Run.Record("Document", "1001").Attribute("parentId")), CStr(_Run.Record("Document", "1001").Attribute("fileId"))))
@@ -89,7 +96,7 @@ Public Module DocumentMoveTry
     Private ReadOnly Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic
 
     Public Sub Run(explorer As Form)
-        For Each job As Action(Of Form) In New Action(Of Form)() {AddressOf CreateFromTemplate, AddressOf Rename, AddressOf MoveByCutAndPaste, AddressOf MoveByDragAndDrop}
+        For Each job As Action(Of Form) In New Action(Of Form)() {AddressOf CreateFromTemplate, AddressOf Rename, AddressOf MoveByCutAndPaste, AddressOf MoveByDragAndDrop, AddressOf CopyAndPaste}
             Try
                 job.Invoke(explorer)
             Catch ex As Exception
@@ -191,6 +198,14 @@ Public Module DocumentMoveTry
                        End Sub)
         DocumentJobsTry.SelectNode(explorer, "Example Ltd", "Legal", "Contracts", "2026-0002 Accounts 2025")
         Console.WriteLine("document dropped: " & DocumentJobsTry.WaitForText(Function() DocumentJobsTry.GridItems(explorer), "Floor plan"))
+    End Sub
+
+    ''' <summary>A document copied with the main window's Ctrl+D (its key handler) and pasted into another file.</summary>
+    Private Sub CopyAndPaste(explorer As Form)
+        DocumentJobsTry.SelectDocument(explorer, "Lease agreement", "Example Ltd", "Legal", "Contracts", "2026-0001 Office lease")
+        OnUi(explorer, Sub() explorer.GetType().GetMethod("GartaNiaExplorer_KeyDown", Flags).Invoke(explorer, {explorer, New KeyEventArgs(Keys.Control Or Keys.D)}))
+        CutAndPaste(explorer, "STD_PASTE_DOCUMENT", "Example Ltd", "Legal", "Contracts", "2026-0002 Accounts 2025")
+        Console.WriteLine("document copied: " & DocumentJobsTry.WaitForText(Function() DocumentJobsTry.GridItems(explorer), "Lease agreement"))
     End Sub
 
     Private Function AllNodes(node As DevComponents.AdvTree.Node) As IEnumerable(Of DevComponents.AdvTree.Node)

@@ -90,7 +90,7 @@ Namespace ActionModel
                 If copied = 0 Then Return DialogResult.Cancel
             End If
             ItemMoveHelper.PerformRefreshAfterMultipleMove(target, nodes, OpenerType)
-            Return DialogResult.OK
+            Return OUAction.OrganisationJobDone(Tree, Explorer, target.Id, target.NodeType)
         End Function
 
         ''' <summary>
