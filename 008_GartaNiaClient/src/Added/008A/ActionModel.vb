@@ -263,12 +263,12 @@ Namespace ActionModel
     End Class
 
     ''' <summary>Copies, cuts and pastes nodes through the clipboard.</summary>
-    Public Class ClipboardAction
+    Partial Public Class ClipboardAction
         Inherits ActionBase
     End Class
 
     ''' <summary>Copy, cut and paste of the selected items.</summary>
-    Public Class CopyCutPasteAction
+    Partial Public Class CopyCutPasteAction
         Inherits ActionBase
     End Class
 
@@ -328,7 +328,7 @@ Namespace ActionModel
     End Class
 
     ''' <summary>The OU folder jobs.</summary>
-    Public Class OUFolderAction
+    Partial Public Class OUFolderAction
         Inherits ActionBase
     End Class
 
@@ -388,7 +388,7 @@ Namespace ActionModel
     End Class
 
     ''' <summary>The OU jobs.</summary>
-    Public Class OUAction
+    Partial Public Class OUAction
         Inherits ActionBase
     End Class
 
