@@ -53,7 +53,7 @@ Public Class DocumentMoveTests
 
     <Fact>
     Public Sub CreateFromTemplate_SavesADocumentWithTheTemplatesContentInTheFile()
-        Assert.Matches("from template: Letter to the landlord[^\n]*docx = Dear customer, thank you for your letter\.", _Run.Output)
+        Assert.Matches("from template: Letter to the landlord\.docx = Dear customer, thank you for your letter\.", _Run.Output)
         Assert.Equal("100", CStr(_Run.FromTemplate().Attribute("parentId")))
         Assert.Contains("again: documents of 2026-0001 Office lease: Lease agreement, Draft lease amendment, Letter to the owner", _Run.Again)
     End Sub
