@@ -1,4 +1,4 @@
-Imports System.IO
+﻿Imports System.IO
 Imports System.Reflection
 Imports System.Windows.Forms
 
@@ -23,7 +23,7 @@ Public Class DocumentMoveTests
             File.WriteAllText(Data, File.ReadAllText(Data).Replace("account=""demo"" domain="""" homeDirectory=""""", $"account=""demo"" domain="""" homeDirectory=""{Path.Combine(Path.GetTempPath(), "DocumentMove" & port)}"""))
             Dim server = ServerStandIn.Start(port, Data, ServerStandIn.LogTo("DocumentMoveTests.server.log"))
             Try
-                Output = ExplorerTry.RunInOwnProcess(port, "DocumentMove")
+                Output = ExplorerTry.RunInOwnProcess(port, "DocumentMove") & ExplorerTry.RunInOwnProcess(port, "DocumentMoveTree")
                 Again = ExplorerTry.RunInOwnProcess(port, "DocumentMoveAgain")
             Finally
                 If Not server.HasExited Then server.Kill()
@@ -96,7 +96,16 @@ Public Module DocumentMoveTry
     Private ReadOnly Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic
 
     Public Sub Run(explorer As Form)
-        For Each job As Action(Of Form) In New Action(Of Form)() {AddressOf CreateFromTemplate, AddressOf Rename, AddressOf MoveByCutAndPaste, AddressOf MoveByDragAndDrop, AddressOf CopyAndPaste}
+        RunJobs(explorer, AddressOf CreateFromTemplate, AddressOf Rename)
+    End Sub
+
+    ''' <summary>The moves, in a client of their own (DocumentMoveTreeTry) after the renames.</summary>
+    Public Sub RunMoves(explorer As Form)
+        RunJobs(explorer, AddressOf MoveByCutAndPaste, AddressOf MoveByDragAndDrop, AddressOf CopyAndPaste)
+    End Sub
+
+    Private Sub RunJobs(explorer As Form, ParamArray jobs As Action(Of Form)())
+        For Each job In jobs
             Try
                 job.Invoke(explorer)
             Catch ex As Exception
@@ -125,10 +134,12 @@ Public Module DocumentMoveTry
     ''' <summary>Types the text into the box of the form (class design) the properties window shows, and saves.</summary>
     Private Sub SaveForm(design As String, box As String, text As String)
         Dim host = DocumentJobsTry.WaitFor("DocumentBaseHost")
+        DocumentJobsTry.WaitForText(Function() OnUi(host, Function() String.Join(",", host.Controls.OfType(Of Control)().Select(Function(c) c.GetType().Name))), design)
         OnUi(host, Sub()
-                       Dim control = host.Controls.OfType(Of Control)().First(Function(c) c.GetType().Name = design)
-                       CType(Member(control, box), TextBox).Text = text
-                       DocumentJobsTry.SaveButton(control).PerformClick()
+                       Dim form = host.Controls.OfType(Of Control)().First(Function(c) c.GetType().Name = design)
+                       CType(Member(form, box), TextBox).Text = text
+                       ' Clicked after this call: a message the save shows would hold the call.
+                       host.BeginInvoke(New MethodInvoker(AddressOf DocumentJobsTry.SaveButton(form).PerformClick))
                    End Sub)
         Try
             DocumentJobsTry.WaitClosed(host)
@@ -213,7 +224,13 @@ Public Module DocumentMoveTry
     End Function
 End Module
 
-''' <summary>After a new log-in: what the first run changed, as the tree and grid show it.</summary>
+Public Module DocumentMoveTreeTry
+    Public Sub Run(explorer As Form)
+        DocumentMoveTry.RunMoves(explorer)
+    End Sub
+End Module
+
+''' <summary>After a new log-in: what the first runs changed, as the tree and grid show it.</summary>
 Public Module DocumentMoveAgainTry
     Public Sub Run(explorer As Form)
         Console.WriteLine("again: " & DocumentJobsTry.Children(explorer, DocumentJobsTry.SelectNode(explorer, "Example Ltd", "Legal")))
