@@ -1,7 +1,7 @@
 Imports System.IO
 Imports System.Windows.Forms
 
-' The client's shortcuts and its recycle bin (issue 17) in GartaNiaExplorer behind its licence
+' The client's shortcuts, its recycle bin and favourites (issue 17) in GartaNiaExplorer behind its licence
 ' checks, against the application-server stand-in: each job runs in a log-in of its own (its Try
 ' module, in the client's process), from the main window's own ribbon buttons, tree and grid, and
 ' is read back from the stand-in's data; each next log-in first lists what the one before made.
@@ -16,7 +16,7 @@ Public Class DocumentShortcutTests
         Public Sub New()
             ' A stand-in started anew for each log-in (on the same data), so that the sessions of the
             ' log-ins before do not count as concurrent users.
-            For Each job In {"CreateFileShortcut", "CreateDocumentShortcut", "DeleteDocumentShortcut", "RestoreDocument", "AddToFavourites"}
+            For Each job In {"CreateFileShortcut", "CreateDocumentShortcut", "DeleteDocumentShortcut", "RestoreDocument", "AddToFavourites", "CreateFavouriteFolder", "DeleteFavouriteFolder"}
                 Dim port = ServerStandIn.FreePort()
                 Dim server = ServerStandIn.Start(port, Data, ServerStandIn.LogTo($"DocumentShortcutTests.{job}.server.log"))
                 Try
@@ -71,7 +71,27 @@ Public Class DocumentShortcutTests
     <Fact>
     Public Sub AddToFavourites_SavesTheSelectedDocumentAmongTheUsersFavourites()
         Assert.Contains("added to favourites: OK", _Run.Output("AddToFavourites"))
+        Assert.Contains("favourites: documents of Favourites: Lease agreement", _Run.Output("AddToFavourites"))
+        Assert.Contains("again: documents of Favourites: Lease agreement", _Run.Output("CreateFavouriteFolder"))
         Assert.Single(_Run.Records("FavouriteContent"), Function(c) CStr(c.Attribute("recordId")) = "1000" AndAlso CStr(c.Attribute("tableId")) = "10" AndAlso CStr(c.Attribute("favouriteFolderId")) = "-1" AndAlso CStr(c.Attribute("userId")) = "1")
+    End Sub
+
+    <Fact>
+    Public Sub CreateFavouriteFolder_ListsTheNewFolderAmongTheFavourites()
+        Assert.Contains("folder made: documents of Favourites: Watch list, Lease agreement", _Run.Output("CreateFavouriteFolder"))
+    End Sub
+
+    <Fact>
+    Public Sub RenameFavouriteFolder_InItsPropertiesShowsTheNewNameInTheTreeAfterANewLogIn()
+        Assert.Contains("folder renamed: documents of Favourites: Cases to watch, Lease agreement", _Run.Output("CreateFavouriteFolder"))
+        Assert.Contains("again: children of Favourites: Cases to watch", _Run.Output("DeleteFavouriteFolder"))
+    End Sub
+
+    <Fact>
+    Public Sub DeleteFavouriteFolder_RemovesTheFolderAndKeepsTheFavourites()
+        Assert.Contains("folder deleted: documents of Favourites: Lease agreement" & vbLf, _Run.Output("DeleteFavouriteFolder").Replace(vbCr, ""))
+        Assert.Empty(_Run.Records("FavouriteFolder"))
+        Assert.Single(_Run.Records("FavouriteContent"))
     End Sub
 End Class
 
@@ -157,11 +177,68 @@ Public Module RestoreDocumentTry
     End Sub
 End Module
 
-''' <summary>The add-to-favourites key on the document Lease agreement selected in the grid.</summary>
+''' <summary>The add-to-favourites key on the document Lease agreement selected in the grid; the tree's favourites node lists it.</summary>
 Public Module AddToFavouritesTry
     Public Sub Run(explorer As Form)
         DocumentJobsTry.SelectDocument(explorer, "Lease agreement", ShortcutTry.OfficeLease)
         Dim result = OnUi(explorer, Function() explorer.GetType().GetMethod("HotKeyDown_AddFafouriteExecute", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(explorer, Nothing))
         Console.WriteLine("added to favourites: " & result.ToString())
+        Console.WriteLine("favourites: " & FavouritesTry.Favourites(explorer, "Lease agreement"))
+    End Sub
+End Module
+
+Public Module FavouritesTry
+    ''' <summary>"documents of Favourites: ..." as the grid lists the favourites node (selected anew) once it shows expected.</summary>
+    Public Function Favourites(explorer As Form, expected As String) As String
+        DocumentJobsTry.SelectNode(explorer, "Example Ltd")
+        DocumentJobsTry.SelectNode(explorer, "Favourites")
+        Return DocumentJobsTry.WaitForText(Function() DocumentJobsTry.GridItems(explorer), expected)
+    End Function
+
+    ''' <summary>Types text into the input box the job opened (the one open form with a text box) and presses its OK.</summary>
+    Public Sub Answer(text As String)
+        Dim box As Form = Nothing
+        Dim stopAt = DateTime.Now.AddSeconds(30)
+        While box Is Nothing AndAlso DateTime.Now < stopAt
+            Threading.Thread.Sleep(300)
+            box = Application.OpenForms.Cast(Of Form)().ToList().FirstOrDefault(Function(f) f.Visible AndAlso f.GetType().Name <> "GartaNiaExplorer" AndAlso f.Controls.OfType(Of TextBox)().Any())
+        End While
+        OnUi(box, Sub()
+                      box.Controls.OfType(Of TextBox)().First().Text = text
+                      box.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "OK").PerformClick()
+                  End Sub)
+        Threading.Thread.Sleep(2000)
+    End Sub
+End Module
+
+''' <summary>
+''' A favourite folder made by the favourite action's job (ADD_FOLDER_FAVOURITE, run as the main window's
+''' key runs it on a workspace root node, which the data has none of), then renamed in its properties (the
+''' ribbon's button on the folder in the favourites' list).
+''' </summary>
+Public Module CreateFavouriteFolderTry
+    Public Sub Run(explorer As Form)
+        Console.WriteLine("again: " & FavouritesTry.Favourites(explorer, "Lease agreement"))
+        Dim action = explorer.GetType().Assembly.GetType("GartaNia.Client.ActionModel.FavouriteContentAction").GetConstructor(Type.EmptyTypes).Invoke(Nothing)
+        action.Job = Global.GartaNia.Fundamentals.Enums.Job.ADD_FOLDER_FAVOURITE
+        action.Explorer = Member(explorer, "OUTreeExplorer")
+        explorer.BeginInvoke(New MethodInvoker(Sub() explorer.GetType().GetMethod("ActionBase_Execute", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(explorer, {action})))
+        FavouritesTry.Answer("Watch list")
+        Console.WriteLine("folder made: " & FavouritesTry.Favourites(explorer, "Watch list"))
+        DocumentJobsTry.SelectDocument(explorer, "Watch list", "Favourites")
+        DocumentJobsTry.Click(explorer, "PropertiesButtonItem")
+        FavouritesTry.Answer("Cases to watch")
+        Console.WriteLine("folder renamed: " & FavouritesTry.Favourites(explorer, "Cases to watch"))
+    End Sub
+End Module
+
+''' <summary>The favourite folder, found again in the tree's favourites node, deleted from the favourites' list (the user confirms).</summary>
+Public Module DeleteFavouriteFolderTry
+    Public Sub Run(explorer As Form)
+        Console.WriteLine("again: " & DocumentJobsTry.Children(explorer, DocumentJobsTry.SelectNode(explorer, "Favourites")))
+        DocumentJobsTry.SelectDocument(explorer, "Cases to watch", "Favourites")
+        DocumentJobsTry.Click(explorer, "DeleteButtonItem")
+        ShortcutTry.Answer("Yes")
+        Console.WriteLine("folder deleted: " & FavouritesTry.Favourites(explorer, "Lease agreement"))
     End Sub
 End Module

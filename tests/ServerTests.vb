@@ -29,7 +29,7 @@ Public Class ServerTests
         Dim user = Users.User.LoadByPassword(anonymous, "demo", "demo", "")
         Assert.Equal(1, user.UserId)
         Dim roots = Nodes.NodeBase.LoadTreeLevel(anonymous, 0, NodeType.Non_Specified, NodeType.Non_Specified)
-        Assert.Equal({"Example Ltd", "Recycle bin"}, roots.Select(Function(n) n.Name))
+        Assert.Equal({"Example Ltd", "Recycle bin", "Favourites"}, roots.Select(Function(n) n.Name))
         Dim documents = Nodes.NodeBase.LoadTreeLevel(anonymous, 100, NodeType.File, NodeType.File, showDocuments:=True)
         Assert.Equal(3, documents.Count)
         Assert.Equal(2, DocumentVersion.LoadLatest(anonymous, 1000).MajorVersion)

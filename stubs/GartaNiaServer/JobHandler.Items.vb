@@ -15,7 +15,7 @@ Partial Public Class JobHandler
                 Dim parentId As Integer = CInt(P_(p, "parentId"))
                 Dim parentType As Integer = CInt(P_(p, "parentType"))
                 Return ListAnswer(_Data.Nodes.Where(Function(n) IsChildOf(n, parentId, parentType)).Select(Function(n) HierarchyItem(n)).Where(Function(i) i IsNot Nothing).
-                                  Concat(ShortcutAndRecycleBinItems(parentId, parentType)))
+                                  Concat(ShortcutAndRecycleBinItems(parentId, parentType, caller)))
         End Select
         Return Nothing
     End Function
@@ -43,6 +43,9 @@ Partial Public Class JobHandler
             Case NODETYPE_DOCUMENT.ToString()
                 kind = "Document"
                 record = _Data.FindRecord("Document", "id", CStr(node.Attribute("id")))
+            Case NODETYPE_FAVOURITEFOLDER
+                kind = "FavouriteFolder"
+                record = _Data.FindRecord("FavouriteFolder", "favouriteFolderId", CStr(node.Attribute("id")))
             Case Else
                 Return Nothing
         End Select
@@ -69,6 +72,9 @@ Partial Public Class JobHandler
                          New XAttribute("majorVersion", CStr(node.Attribute("majorVersion"))), New XAttribute("minorVersion", CStr(node.Attribute("minorVersion"))),
                          New XAttribute("number", Value(record, "number", "")), New XAttribute("checkedOutToId", CStr(node.Attribute("checkedoutto"))),
                          New XAttribute("fileSize", CStr(node.Attribute("fileSize"))))
+            Case "FavouriteFolder"
+                item.Add(New XAttribute("tableId", Value(record, "tableId", "0")))
+                item.SetAttributeValue("createdById", Value(record, "userId", "0"))
         End Select
         Return item
     End Function

@@ -2,7 +2,10 @@
 ' favourites and the recycle bin's view: a shortcut (Shortcut record: the node it lies in, the table
 ' and record it points to) saved, found and deleted; a file's shortcut shows in the tree under its
 ' node, a document's in the explorer grid of its node; a user's favourite folders (FavouriteFolder)
-' and favourites (FavouriteContent: a record in a folder, -1 the root) saved, loaded and deleted;
+' and favourites (FavouriteContent: a record in a folder, -1 the root) saved, loaded and deleted,
+' listed below the tree's favourites node (a virtual node of the data, its virtual node type
+' Favourites, 122, as its id): its tree level holds the caller's folders, its explorer items those
+' folders and the records the caller added there;
 ' the recycle bin's folders list the deleted documents (RecycleBinItem records,
 ' JobHandler.Documents.vb) by the day they were deleted. Each answers from the data file and writes
 ' what it changes back to it.
@@ -12,6 +15,10 @@ Partial Public Class JobHandler
     Private Const NODETYPE_SHORTCUTDOCUMENT As String = "64"
     Private Const NODETYPE_ARCHIVEFOLDERNODE As String = "513"
     Private Const ARCHIVEFOLDER_TODAY As String = "1"
+    Private Const NODETYPE_VIRTUALNODE As String = "19"
+    Private Const NODETYPE_FAVOURITEFOLDER As String = "135"
+    Private Const VIRTUALNODE_FAVOURITES As String = "122"
+    Private Const FAVOURITES_ROOT As String = "-1"
 
     ''' <summary>
     ''' The shortcut jobs of RunJob's Select.
@@ -105,10 +112,59 @@ Partial Public Class JobHandler
     End Function
 
     ''' <summary>
-    ''' The explorer items under the parent beyond its nodes: the shortcuts to documents in it, and
-    ''' in a recycle bin folder the documents deleted that day (Today) or before (the other folders).
+    ''' The favourite folder whose content the parent shows: FAVOURITES_ROOT for the favourites node
+    ''' (and a favourite folder 0, the root too), the folder's id for a favourite folder; Nothing
+    ''' for any other parent.
     ''' </summary>
-    Private Function ShortcutAndRecycleBinItems(ByVal parentId As Integer, ByVal parentType As Integer) As IEnumerable(Of XElement)
+    Private Shared Function FavouriteFolderOf(ByVal parentId As Integer, ByVal parentType As Integer) As String
+        If parentType.ToString() = NODETYPE_VIRTUALNODE AndAlso parentId.ToString() = VIRTUALNODE_FAVOURITES Then Return FAVOURITES_ROOT
+        If parentType.ToString() <> NODETYPE_FAVOURITEFOLDER Then Return Nothing
+        Return If(parentId <= 0, FAVOURITES_ROOT, parentId.ToString())
+    End Function
+
+    ''' <summary>The caller's favourite folders in the folder (a root folder's parent is -1 or 0).</summary>
+    Private Function FavouriteFolders(ByVal folderId As String, ByVal caller As CallContext) As IEnumerable(Of XElement)
+        Return _Data.Records("FavouriteFolder").Where(Function(f) CStr(f.Attribute("userId")) = CallerUserId(caller) AndAlso
+                                                           If(folderId = FAVOURITES_ROOT, CInt(f.Attribute("parentId")) <= 0, CStr(f.Attribute("parentId")) = folderId))
+    End Function
+
+    ''' <summary>The tree node of a favourite folder: in its parent folder, a root folder in the favourites node.</summary>
+    Private Function FavouriteFolderNode(ByVal folder As XElement, ByVal caller As CallContext) As XElement
+        Dim root As Boolean = CInt(folder.Attribute("parentId")) <= 0
+        Dim id As String = CStr(folder.Attribute("favouriteFolderId"))
+        Return New XElement("FavouriteFolderNode", New XAttribute("id", id), New XAttribute("name", CStr(folder.Attribute("name"))),
+                            New XAttribute("parent", If(root, VIRTUALNODE_FAVOURITES, CStr(folder.Attribute("parentId")))),
+                            New XAttribute("parentNodeType", If(root, NODETYPE_VIRTUALNODE, NODETYPE_FAVOURITEFOLDER)), New XAttribute("nodeType", NODETYPE_FAVOURITEFOLDER),
+                            New XAttribute("tableId", CStr(folder.Attribute("tableId"))), New XAttribute("userId", CStr(folder.Attribute("userId"))),
+                            New XAttribute("hasChildren", If(FavouriteFolders(id, caller).Any(), "1", "0")))
+    End Function
+
+    ''' <summary>
+    ''' The tree level with the caller's favourite folders: those of the favourite folder (or of the
+    ''' favourites node) in place of the data's; the favourites node marked as having children when
+    ''' the caller has folders.
+    ''' </summary>
+    Private Function WithFavouriteFolders(ByVal level As IEnumerable(Of XElement), ByVal p As Dictionary(Of String, String), ByVal caller As CallContext) As IEnumerable(Of XElement)
+        Dim folderId As String = FavouriteFolderOf(CInt(P_(p, "parentId")), CInt(P_(p, "parentType")))
+        If folderId IsNot Nothing Then Return FavouriteFolders(folderId, caller).Select(Function(f) FavouriteFolderNode(f, caller)).ToList()
+        For Each node As XElement In level.Where(Function(n) FavouriteFolderOf(CInt(n.Attribute("id")), CInt(n.Attribute("nodeType"))) = FAVOURITES_ROOT)
+            node.SetAttributeValue("hasChildren", If(FavouriteFolders(FAVOURITES_ROOT, caller).Any(), "1", "0"))
+        Next
+        Return level
+    End Function
+
+    ''' <summary>
+    ''' The explorer items under the parent beyond its nodes: the shortcuts to documents in it; in a
+    ''' recycle bin folder the documents deleted that day (Today) or before (the other folders); in
+    ''' the favourites node or a favourite folder the caller's folders and favourites there.
+    ''' </summary>
+    Private Function ShortcutAndRecycleBinItems(ByVal parentId As Integer, ByVal parentType As Integer, ByVal caller As CallContext) As IEnumerable(Of XElement)
+        Dim folderId As String = FavouriteFolderOf(parentId, parentType)
+        If folderId IsNot Nothing Then
+            Return FavouriteFolders(folderId, caller).Select(Function(f) HierarchyItem(FavouriteFolderNode(f, caller))).
+                Concat(_Data.Records("FavouriteContent").Where(Function(c) CStr(c.Attribute("userId")) = CallerUserId(caller) AndAlso CStr(c.Attribute("favouriteFolderId")) = folderId).
+                       Select(Function(c) ReferencedRecord(CStr(c.Attribute("tableId")), CStr(c.Attribute("recordId")))).Where(Function(n) n IsNot Nothing).Select(Function(n) HierarchyItem(n))).ToList()
+        End If
         If parentType.ToString() = NODETYPE_ARCHIVEFOLDERNODE Then
             Dim today As Boolean = parentId.ToString() = ARCHIVEFOLDER_TODAY
             Return _Data.Records("RecycleBinItem").Select(Function(r) r.Elements().First()).Select(Function(n) Tuple.Create(n, DocumentRecord(CStr(n.Attribute("id"))))).

@@ -141,7 +141,8 @@ Partial Public Class JobHandler
                 Dim journalLevel As IEnumerable(Of XElement) = JournalTreeLevel(p)
                 If journalLevel IsNot Nothing Then Return ListAnswer(journalLevel)
                 ' A level of the templates (nodeType Template) holds the template documents too.
-                Return ListAnswer(TreeLevel(CInt(P_(p, "parentId")), CInt(P_(p, "parentType")), P_(p, "showDocuments") = "1" OrElse P_(p, "nodeType") = NODETYPE_TEMPLATE))
+                ' The favourites node holds the caller's favourite folders (JobHandler.Shortcuts.vb).
+                Return ListAnswer(WithFavouriteFolders(TreeLevel(CInt(P_(p, "parentId")), CInt(P_(p, "parentType")), P_(p, "showDocuments") = "1" OrElse P_(p, "nodeType") = NODETYPE_TEMPLATE), p, caller))
             Case "NodeBase_LoadByIdAndType"
                 Return ObjectAnswer(WithHasChildren(_Data.Nodes.FirstOrDefault(Function(n) CStr(n.Attribute("id")) = P_(p, "id") AndAlso CStr(n.Attribute("nodeType")) = P_(p, "nodeType")), True))
             Case "OrganizationalUnitLoadById"
