@@ -457,6 +457,16 @@ Namespace UserInterface.Forms
         ' setup is skipped.
         OUTree.CrumbBar = ExplorerTreeViewPathSelector
 
+        ' The OneDrive buttons run the explorer manager's handlers of their names (it is read at the click).
+        AddHandler SendToOneDriveButtonItem.Click, Sub(item As Object, args As EventArgs) MyApplication.ExplorerManager.SendToOneDriveButtonItem_Click(item, args)
+        AddHandler Media_SendToOneDriveButton.Click, Sub(item As Object, args As EventArgs) MyApplication.ExplorerManager.SendToOneDriveButtonItem_Click(item, args)
+        AddHandler OneDriveDocumentOpenLinkInOneDriveButton.Click, Sub(item As Object, args As EventArgs) MyApplication.ExplorerManager.OneDriveDocumentOpenLinkInOneDriveButton_Click(item, args)
+        AddHandler OneDriveDocumentCopyLinkToClipboardButton.Click, Sub(item As Object, args As EventArgs) MyApplication.ExplorerManager.OneDriveDocumentCopyLinkToClipboardButton_Click(item, args)
+        AddHandler OneDriveDocumentSendLinkByEmailButton.Click, Sub(item As Object, args As EventArgs) MyApplication.ExplorerManager.OneDriveDocumentSendLinkByEmailButton_Click(item, args)
+        AddHandler OneDriveDocumentUpdateOneDriveButton.Click, Sub(item As Object, args As EventArgs) MyApplication.ExplorerManager.OneDriveDocumentUpdateOneDriveButton_Click(item, args)
+        AddHandler OneDriveDocumentUpdateGartaNiaButton.Click, Sub(item As Object, args As EventArgs) MyApplication.ExplorerManager.OneDriveDocumentUpdateGartaNiaButton_Click(item, args)
+        AddHandler OneDriveDocumentUnpublishButton.Click, Sub(item As Object, args As EventArgs) MyApplication.ExplorerManager.OneDriveDocumentUnpublishButton_Click(item, args)
+
         ' When a security login is still needed, none of the setup below runs.
         If Not My.Application.SecurityLoginNeeded Then
 
