@@ -43,13 +43,20 @@ Public Class TabsMoreTests
     End Sub
 
     <Fact>
-    Public Sub AgendaFolders_AFolderIsMadeWithItsButtonAndDeleted()
+    Public Sub AgendaFolders_AFolderIsMadeWithItsButtonRenamedInItsPropertiesAndDeleted()
         Dim port = ServerStandIn.FreePort()
         Dim data = ServerStandIn.CopyData()
+        ' demo's Administrator role also edits the agenda's settings (folders are its to change).
+        Dim document = XDocument.Load(data)
+        document.Root.Element("records").Elements("OrganizationalRole").Single(Function(r) r.Attribute("roleId").Value = "21").Element("functions").
+            Add(New XElement("OrganizationalFunction", New XAttribute("functionId", CInt(Global.GartaNia.Fundamentals.Enums.[Function].EDIT_AGENDA_ADMIN_SETTINGS))))
+        document.Save(data)
         Dim server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("TabsMoreTests.server.log"))
         Try
             Dim output = ExplorerTry.RunInOwnProcess(port, "AgendaFolders")
             Assert.Contains("folders after the new folder: Minutes", output)
+            Assert.Contains("properties enabled: True", output)
+            Assert.Contains("folders after the properties: Board minutes, saved: Board minutes", output)
             Assert.Contains("folders after the delete: (none)", output)
             Assert.DoesNotContain("failed", output)
             Assert.Empty(XDocument.Load(data).Root.Element("records").Elements("AgendaFolder"))
@@ -278,8 +285,8 @@ Public Module AgendaObjectsTry
 End Module
 
 ''' <summary>
-''' Agenda folders: demo makes a folder at the agenda's top with the new-folder button and deletes
-''' it (the main window's folder action with the delete button's job).
+''' Agenda folders: demo makes a folder at the agenda's top with the new-folder button, renames it
+''' with the Properties button and deletes it with the Delete button (the tree focused on the folder).
 ''' </summary>
 Public Module AgendaFoldersTry
     Public Sub Run(explorer As Form)
@@ -295,13 +302,30 @@ Public Module AgendaFoldersTry
         Threading.Thread.Sleep(1000)
         Console.WriteLine("folders after the new folder: " & NodeNames(explorer, root))
 
-        ExplorerTry.ShowChildren(explorer, root, "Minutes")
+        SelectFolder(explorer, tree, root, "Minutes")
+        Dim properties = CType(Member(explorer, "AgendaFunctionsPropertiesButtonItem"), DevComponents.DotNetBar.BaseItem)
+        Console.WriteLine("properties enabled: " & OnUi(explorer, Function() properties.Enabled))
+        explorer.BeginInvoke(New MethodInvoker(Sub() properties.RaiseClick()))
+        field = WaitForObjectForm(host)
+        OnUi(host, Sub() CType(Member(field, "_NameBox"), TextBox).Text = "Board minutes")
+        ClickChildButton(field)
+        Threading.Thread.Sleep(1000)
+        Dim folderId = CType(OnUi(explorer, Function() root.Nodes(0).Tag), Nodes.NodeBase).Id
+        Console.WriteLine("folders after the properties: {0}, saved: {1}", NodeNames(explorer, root), Agenda.Folder.LoadById(Global.GartaNia.Client.Common.MyApplication.Provider, folderId).Name)
+
+        SelectFolder(explorer, tree, root, "Board minutes")
+        OnUi(explorer, Sub() CType(Member(explorer, "AgendaFunctionsDeleteButtonItem"), DevComponents.DotNetBar.BaseItem).RaiseClick())
+        Console.WriteLine("folders after the delete: " & NodeNames(explorer, root))
+    End Sub
+
+    ''' <summary>Selects the agenda folder name under root in the focused tree (the ribbon's buttons follow it).</summary>
+    Private Sub SelectFolder(explorer As Form, tree As DevComponents.AdvTree.AdvTree, root As DevComponents.AdvTree.Node, name As String)
+        Dim folder = ExplorerTry.ShowChildren(explorer, root, name)
         OnUi(explorer, Sub()
                            tree.Focus()
-                           tree.SelectedNode = root.Nodes(0)
-                           TabsTry.CallMember(explorer, "PerformAgendaFolderAction", Global.GartaNia.Fundamentals.Enums.Job.Agenda_FolderDelete)
+                           tree.SelectedNode = folder
                        End Sub)
-        Console.WriteLine("folders after the delete: " & NodeNames(explorer, root))
+        Threading.Thread.Sleep(1000)
     End Sub
 End Module
 

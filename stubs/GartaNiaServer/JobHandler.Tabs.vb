@@ -159,7 +159,9 @@ Partial Public Class JobHandler
                 SetTreeNode("AgendaFolderNode", folderId, NODETYPE_AGENDA_FOLDER, Attr(folder, "name"), Attr(folder, "parentId"), Attr(folder, "parentType"), New XAttribute("hasContent", "0"))
                 Return folderId.ToString()
             Case "Agenda_FolderLoadById"
-                Return ObjectAnswer(_Data.FindRecord("AgendaFolder", "id", P_(p, "id")))
+                ' Kept as AgendaFolder beside the file folders, answered in the model's Folder form.
+                Dim folder As XElement = _Data.FindRecord("AgendaFolder", "id", P_(p, "id"))
+                Return ObjectAnswer(If(folder Is Nothing, Nothing, New XElement("Folder", folder.Attributes())))
             Case "Agenda_FolderDelete"
                 RemoveAgendaRecord("AgendaFolder", "id", P_(p, "id"), NODETYPE_AGENDA_FOLDER)
                 Return String.Empty

@@ -711,7 +711,9 @@ Public Class Convert
       Return AgendaObjectType.AgendaCommitteeChild
     Else
       Dim objectType As AgendaObjectType = -1
-      If nodeType = NodeType.AgendaClassification Then
+      If nodeType = NodeType.AgendaFolder Then
+        objectType = AgendaObjectType.AgendaFolder
+      ElseIf nodeType = NodeType.AgendaClassification Then
         objectType = AgendaObjectType.Classification
       ElseIf nodeType = NodeType.AgendaLocation Then
         objectType = AgendaObjectType.Location

@@ -9,8 +9,8 @@ Namespace ActionModel
         ''' <summary>
         ''' AgendaAddCommittee makes a committee under the node Id/Type (the agenda root or a
         ''' folder); CMD_CREATE_MEETING a meeting of the committee selected in the agenda tree; the
-        ''' AgendaAddFolder a folder there; the properties jobs open the committee or meeting Id in
-        ''' its form, the delete jobs delete it (and a folder);
+        ''' AgendaAddFolder a folder there; the properties jobs open the committee, folder or meeting
+        ''' Id in its form, the delete jobs delete it (and a folder);
         ''' the lock, unlock, start and end buttons move the meeting Id on to their stage. OK when
         ''' the form saved or the job was done; ActionId then holds the id and the tree and the
         ''' explorer show it.
@@ -44,10 +44,17 @@ Namespace ActionModel
                     Fundamentals.Model.Agenda.Folder.Delete(provider, Id)
                     ReloadParentLevel(Me)
                     Return DialogResult.OK
-                Case Fundamentals.Enums.Job.Agenda_CommitteeEdit
-                    Dim committee As Fundamentals.Model.Agenda.Committee = Fundamentals.Model.Agenda.Committee.LoadById(provider, Id)
-                    If committee Is Nothing Then Return DialogResult.Cancel
-                    Using edit As New UserInterface.Agenda.CommitteeEditField(committee)
+                Case Fundamentals.Enums.Job.Agenda_CommitteeEdit, Fundamentals.Enums.Job.Agenda_FolderEdit
+                    Dim edit As UserInterface.Agenda.NamedAgendaEditField
+                    If Job = Fundamentals.Enums.Job.Agenda_FolderEdit Then
+                        Dim folder As Fundamentals.Model.Agenda.Folder = Fundamentals.Model.Agenda.Folder.LoadById(provider, Id)
+                        edit = If(folder Is Nothing, Nothing, New UserInterface.Agenda.AgendaFolderEditField(folder))
+                    Else
+                        Dim committee As Fundamentals.Model.Agenda.Committee = Fundamentals.Model.Agenda.Committee.LoadById(provider, Id)
+                        edit = If(committee Is Nothing, Nothing, New UserInterface.Agenda.CommitteeEditField(committee))
+                    End If
+                    If edit Is Nothing Then Return DialogResult.Cancel
+                    Using edit
                         Dim result As DialogResult = CommonFunctions.OpenGartaniaObjectDocument(edit.Key, edit, Client.Label.GetLabel("@General_Properties"))
                         If result = DialogResult.OK Then
                             ActionId = Id
