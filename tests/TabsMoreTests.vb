@@ -243,8 +243,8 @@ End Module
 
 ''' <summary>
 ''' Agenda objects: demo renames a committee in its properties, opens its meeting with a double-click
-''' and retitles it, deletes the meeting and then the committee, each through the main window's
-''' committee or meeting action with the job its properties or delete button carries.
+''' and retitles it, deletes the meeting selected in the list with the Delete button, then the
+''' committee through the main window's committee action with the job its delete button carries.
 ''' </summary>
 Public Module AgendaObjectsTry
     Public Sub Run(explorer As Form)
@@ -272,7 +272,7 @@ Public Module AgendaObjectsTry
         Console.WriteLine("meetings after the details: " & Meetings(explorer))
 
         SelectMeeting(explorer, meetingId)
-        OnUi(explorer, Sub() TabsTry.CallMember(explorer, "PerformMeetingAction", Global.GartaNia.Fundamentals.Enums.Job.Agenda_MeetingDelete))
+        OnUi(explorer, Sub() CType(Member(explorer, "AgendaFunctionsDeleteButtonItem"), DevComponents.DotNetBar.BaseItem).RaiseClick())
         Console.WriteLine("meetings after the delete: " & Meetings(explorer))
 
         OnUi(explorer, Sub()

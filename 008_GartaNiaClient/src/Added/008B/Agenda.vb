@@ -126,9 +126,10 @@ Namespace UserInterface
             End Get
         End Property
 
-        ''' <summary>The kind of the selected object.</summary>
+        ''' <summary>The kind of the selected object (a meeting of the list: Meeting, as the ribbon's check reads it).</summary>
         Public ReadOnly Property CurrentObjectType As Fundamentals.Enums.AgendaObjectType
             Get
+                If _Meetings.Visible AndAlso SelectedMeeting IsNot Nothing Then Return Fundamentals.Enums.AgendaObjectType.Meeting
                 Dim node As Fundamentals.Model.Nodes.NodeBase = SelectedTreeExplorerNode
                 If node Is Nothing Then Return CType(-1, Fundamentals.Enums.AgendaObjectType)
                 Return Fundamentals.Enums.Convert.NodeTypeToAgendaObjectType(node.NodeType)
