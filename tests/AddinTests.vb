@@ -37,6 +37,7 @@ Public Class AddinTests
     Private Const CheckInButtonId As String = "adxRibbonButton_becfc09cc8fc43128e810ed6b7b84462"
     Private Const SaveAsPdfButtonId As String = "adxRibbonButton_960a2a1fc9ff49af97eb032a5b4e6fa0"
     Private Const DistributionMergeButtonId As String = "adxRibbonButton_62ebd4f9a54f4af49ab11f7d4324814b"
+    Private Const PdfUaButtonId As String = "adxRibbonButton_807F4C8791A149CCAAE26D223285746C"
     Private Const Account As String = "demo"
     Private Const Password As String = "Addin-Test-1"
 
@@ -151,8 +152,12 @@ Public Class AddinTests
     Private _hostUser As String
 
     ''' <summary>Runs the host example with args and returns what it printed.</summary>
+    ''' <summary>The host example runs behind the licence checks (AddinTry), in a process of this assembly.</summary>
+    Private _behindLicence As Boolean
+
     Private Function RunHost(ParamArray args As String()) As String
-        Dim start As New ProcessStartInfo("mono", "AddinHost.exe " & String.Join(" ", args.Select(Function(a) """" & a & """"))) With {
+        Dim program = If(_behindLicence, $"""{GetType(AddinTry).Assembly.Location}"" addin ""{_hostDir}"" ", "AddinHost.exe ")
+        Dim start As New ProcessStartInfo("mono", program & String.Join(" ", args.Select(Function(a) """" & a & """"))) With {
             .UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = _hostDir}
         start.EnvironmentVariables("MONO_IOMAP") = "all"
         If _hostUser IsNot Nothing Then start.EnvironmentVariables("USER") = _hostUser
@@ -434,6 +439,16 @@ Public Class AddinTests
         Assert.DoesNotContain("SigningADXWordTaskPane: shown", output)
     End Sub
 
+    ' PDF/UA, behind the licence checks (the licence's PdfUaSupport module, the Aspose libraries
+    ' licensed): the test form saves a copy of the edited document as PDF and lists the PDF/UA marks.
+    <Fact>
+    Public Sub PdfUaTestListsTheMarksOfTheDocumentSavedAsPdf()
+        _behindLicence = True
+        Dim output = RunHost("--word", "--open", _leaseAgreement, "--login", Account, Password, PdfUaButtonId)
+        Assert.Contains("Click """ & PdfUaButtonId & """: OnClick raised", output)
+        Assert.Matches("Dialog PdfUaTestForm ""PDF/UA - Lease agreement"": .*\[[ x]\] Tagged content", output)
+    End Sub
+
     ' A task pane: once demo is logged on, Word's ribbon shows the phrase library button, whose click
     ' opens the add-in's phrase library pane.
     <Fact>
@@ -444,3 +459,26 @@ Public Class AddinTests
     End Sub
 
 End Class
+
+''' <summary>
+''' The host example begun behind the licence checks, in a process of this assembly (ExplorerTry.Main
+''' with "addin", the host's folder and its arguments): the licence object a check would hand on put in
+''' the licence field of the add-in's MyApplication, the Aspose stand-in in the state a valid licence
+''' file leaves, then the host's own entry point, run from its folder.
+''' </summary>
+Public Module AddinTry
+    Public Function Run(args As String()) As Integer
+        Dim hostDir = args(0)
+        AddHandler AppDomain.CurrentDomain.AssemblyResolve, Function(sender, e)
+                                                                 Dim file = Path.Combine(hostDir, New Reflection.AssemblyName(e.Name).Name & ".dll")
+                                                                 Return If(IO.File.Exists(file), Reflection.Assembly.LoadFrom(file), Nothing)
+                                                             End Function
+        Directory.SetCurrentDirectory(hostDir)
+        For Each field In GetType(GartaNia.Client.Common.MyApplication).GetFields(Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).Where(Function(f) f.FieldType Is GetType(GartaNia.Fundamentals.Model.License.License))
+            field.SetValue(Nothing, ExplorerTry.MakeLicence())
+        Next
+        Aspose.LicenseState.Licensed = True
+        Dim host = Reflection.Assembly.LoadFrom(Path.Combine(hostDir, "AddinHost.exe"))
+        Return CInt(host.EntryPoint.Invoke(Nothing, New Object() {args.Skip(1).ToArray()}))
+    End Function
+End Module

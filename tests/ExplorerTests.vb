@@ -41,6 +41,7 @@ Public Module ExplorerTry
     Public Function Main(args As String()) As Integer
         If args.Length < 2 Then Return 1
         If args(0) = "setup" Then Return InstallTry.Install(args(1))
+        If args(0) = "addin" Then Return AddinTry.Run(args.Skip(1).ToArray())
         Dim url = $"http://127.0.0.1:{args(1)}/GartaNia/GartaNiaWebServer/Service.asmx"
         Dim settings = CType(ClientAssembly.GetType("GartaNia.Client.Settings", True).GetProperty("Default", Flags).GetValue(Nothing), Configuration.SettingsBase)
         settings("GartaNiaServer") = url
@@ -93,11 +94,7 @@ Public Module ExplorerTry
     ''' </summary>
     Private Sub PutLicenceBehindTheChecks()
         Dim licenceType = GetType(GartaNia.Fundamentals.Model.License.License)
-        Dim modules = String.Concat([Enum].GetValues(GetType(GartaNia.Fundamentals.Model.License.LicenseType)).Cast(Of Integer)().Distinct().Where(Function(id) id > 0).
-            Select(Function(id) $"<module id=""{id}"" count=""{If(id <= 2, 5, 0)}"" isCountModule=""{(id <= 2).ToString().ToLowerInvariant()}"" />"))
-        Dim xml = $"<installation><license name=""Test"" dataBase=""data.xml"" dataBaseServerName=""127.0.0.1"" licenseExpire=""2030-12-31""><modules>{modules}</modules></license></installation>"
-        Dim make = licenceType.GetConstructors(BindingFlags.Instance Or BindingFlags.NonPublic).First(Function(c) c.GetParameters().Length = 3)
-        Dim licence = make.Invoke(New Object() {xml, Nothing, Nothing})
+        Dim licence = MakeLicence()
         Dim app = ClientAssembly.GetType("GartaNia.Client.My.MyProject", True).GetProperty("Application", Flags).GetValue(Nothing)
         For Each type In {ClientAssembly, GetType(GartaNia.Client.Common.MyApplication).Assembly}.SelectMany(Function(a) LoadableTypes(a)).Where(Function(t) t.Name = "MyApplication")
             For Each field In type.GetFields(Flags).Where(Function(f) f.FieldType Is licenceType AndAlso (f.IsStatic OrElse type.IsInstanceOfType(app)))
@@ -105,6 +102,15 @@ Public Module ExplorerTry
             Next
         Next
     End Sub
+
+    ''' <summary>The licence object (every module), made from the licence's XML form by the License class's own constructor.</summary>
+    Friend Function MakeLicence() As GartaNia.Fundamentals.Model.License.License
+        Dim modules = String.Concat([Enum].GetValues(GetType(GartaNia.Fundamentals.Model.License.LicenseType)).Cast(Of Integer)().Distinct().Where(Function(id) id > 0).
+            Select(Function(id) $"<module id=""{id}"" count=""{If(id <= 2, 5, 0)}"" isCountModule=""{(id <= 2).ToString().ToLowerInvariant()}"" />"))
+        Dim xml = $"<installation><license name=""Test"" dataBase=""data.xml"" dataBaseServerName=""127.0.0.1"" licenseExpire=""2030-12-31""><modules>{modules}</modules></license></installation>"
+        Dim make = GetType(GartaNia.Fundamentals.Model.License.License).GetConstructors(BindingFlags.Instance Or BindingFlags.NonPublic).First(Function(c) c.GetParameters().Length = 3)
+        Return CType(make.Invoke(New Object() {xml, Nothing, Nothing}), GartaNia.Fundamentals.Model.License.License)
+    End Function
 
     Private Function LoadableTypes(assembly As Assembly) As IEnumerable(Of Type)
         Try

@@ -19,7 +19,7 @@ Namespace Global.GartaNia.Client.PdfUa
 
         Public Sub New(ByVal document As GartaNia.Fundamentals.Model.Document)
             _Document = document
-            Text = "PDF/UA - " & document.Name
+            Text = "PDF/UA - " & document.Title
             StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
             Size = New System.Drawing.Size(460, 320)
             _ResultList.Dock = System.Windows.Forms.DockStyle.Fill
@@ -37,7 +37,7 @@ Namespace Global.GartaNia.Client.PdfUa
             AddHandler _SaveDraftButton.Click, Sub() RaiseEvent NeedToSaveDraft(Me, EventArgs.Empty)
         End Sub
 
-        ''' <summary>The Word file to test instead of the document's check-out file (a copy of the open document).</summary>
+        ''' <summary>The Word file to test instead of the document's check-out file (a copy of the open document); one that names no file (the add-in copies only a document not yet stored) leaves the check-out file, which the add-in saved first.</summary>
         Public Property OverrideDocumentPath As String
 
         Protected Overrides Sub OnShown(ByVal e As EventArgs)
@@ -48,7 +48,7 @@ Namespace Global.GartaNia.Client.PdfUa
         ''' <summary>Saves the Word file as PDF and lists each PDF/UA mark as found or missing.</summary>
         Private Sub RunTest()
             _ResultList.Items.Clear()
-            Dim sourcePath As String = If(String.IsNullOrEmpty(OverrideDocumentPath), _Document.CheckOutPath, OverrideDocumentPath)
+            Dim sourcePath As String = If(IO.File.Exists(OverrideDocumentPath), OverrideDocumentPath, _Document.CheckOutPath)
             If String.IsNullOrEmpty(sourcePath) OrElse Not IO.File.Exists(sourcePath) Then
                 _ResultList.Items.Add("The document file was not found: " & sourcePath)
                 Return

@@ -56,6 +56,8 @@ Module Dialogs
         End If
         Dim texts As IEnumerable(Of String) = AllControls(form).Where(Function(c) TypeOf c Is Label OrElse TypeOf c Is TextBoxBase AndAlso CType(c, TextBoxBase).ReadOnly).
                                               Select(Function(c) c.Text.Trim()).Where(Function(t) t.Length > 0).ToList()
+        ' A list's lines (a test's results) are read as a person reads them.
+        texts = texts.Concat(AllControls(form).OfType(Of ListBox)().SelectMany(Function(l) l.Items.Cast(Of Object)().Select(Function(i) l.GetItemText(i))))
         ' The runtime's message box draws its text itself rather than in a label.
         Dim messageField As Reflection.FieldInfo = form.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
         If messageField IsNot Nothing Then texts = texts.Concat({CStr(messageField.GetValue(form))})
