@@ -37,6 +37,7 @@ Public Class AddinTests
     Private Const CheckInButtonId As String = "adxRibbonButton_becfc09cc8fc43128e810ed6b7b84462"
     Private Const SaveAsPdfButtonId As String = "adxRibbonButton_960a2a1fc9ff49af97eb032a5b4e6fa0"
     Private Const DistributionMergeButtonId As String = "adxRibbonButton_62ebd4f9a54f4af49ab11f7d4324814b"
+    Private Const SignWithNemIdButtonId As String = "adxRibbonButton_197fb53b654548738bc322b9b946634a"
     Private Const PdfUaButtonId As String = "adxRibbonButton_807F4C8791A149CCAAE26D223285746C"
     Private Const Account As String = "demo"
     Private Const Password As String = "Addin-Test-1"
@@ -437,6 +438,22 @@ Public Class AddinTests
         Assert.Contains("the button is hidden or disabled", afterClick.Substring(0, afterClick.IndexOf(vbLf)))
         Assert.Contains("] Check in published", afterClick)
         Assert.DoesNotContain("SigningADXWordTaskPane: shown", output)
+    End Sub
+
+    ' Publish and sign with NemID, behind the licence checks (the licence's ESigning module; the
+    ' setting EnabledSigningTypes, which this run's data sets to both types): the finish-editing menu's
+    ' signing menu offers it; its click closes the copy, files it as the published version 3.0 and
+    ' leaves the mode (6, NemID) in demo's recently used list for the signing request.
+    <Fact>
+    Public Sub PublishAndSignWithNemIdPublishesTheDocumentForSigning()
+        _behindLicence = True
+        ChangeData(Sub(store) store.Root.Element("settings").Add(New XElement("Value", New XAttribute("setting", 1167), New XAttribute("value", 10317), New XAttribute("userValue", ""), New XAttribute("allowUserSetting", 0))))
+        Dim output = RunHost("--word", "--open", _leaseAgreement, "--login", Account, Password, SignWithNemIdButtonId)
+        Assert.Contains("Click """ & SignWithNemIdButtonId & """: OnClick raised" & vbLf & "Documents open in Word: 0", output)
+        Dim records = LoadData().Root.Element("records")
+        Dim published = records.Elements("DocumentVersion").Last(Function(v) CStr(v.Attribute("documentId")) = "1000")
+        Assert.Equal({"3", "0", "1"}, {CStr(published.Attribute("majorVersion")), CStr(published.Attribute("minorVersion")), CStr(published.Attribute("active"))})
+        Assert.Contains(records.Elements("MostRecentlyUsed"), Function(m) CStr(m.Attribute("recordId")) = "1000" AndAlso CStr(m.Attribute("recordString")) = "6|SilentCheckin")
     End Sub
 
     ' PDF/UA, behind the licence checks (the licence's PdfUaSupport module, the Aspose libraries

@@ -100,7 +100,7 @@ Partial Public Class JobHandler
                             New XAttribute("typeName", ""), New XAttribute("typeId", attribute("documentTypeId", "0")),
                             New XAttribute("documentType", attribute("documentTypeId", "0")), New XAttribute("fileId", attribute("FileID", "0")),
                             New XAttribute("fileSize", attribute("fileSize", "0")), New XAttribute("Number", ""),
-                            New XAttribute("extension", attribute("extension", "")), New XAttribute("majorVersion", attribute("majorVersion", "1")),
+                            New XAttribute("extension", If(If(record IsNot Nothing, CStr(record.Attribute("extension")), Nothing), attribute("extension", ""))), New XAttribute("majorVersion", attribute("majorVersion", "1")),
                             New XAttribute("minorVersion", attribute("minorVersion", "0")),
                             New XAttribute("created", If(created, attribute("checkOutDate", "2026-01-01 00:00:00Z"))),
                             New XAttribute("lastEdited", If(lastEdited, attribute("checkOutDate", "2026-01-01 00:00:00Z"))),

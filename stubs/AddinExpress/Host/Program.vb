@@ -206,9 +206,11 @@ Module Program
         Return 0
     End Function
 
-    ''' <summary>A button in a dynamic menu is clicked once the menu is open: the menus holding the buttons are opened (OnCreate) first.</summary>
-    Private Sub OpenMenusHolding(ByVal addin As ADXAddinModule, ByVal buttons As List(Of ADXRibbonButton), ByVal window As Object)
-        For Each menu As ADXRibbonMenu In FindComponents(Of ADXRibbonMenu)(addin).Where(Function(m) m.Controls.Any(Function(c) buttons.Contains(TryCast(c, ADXRibbonButton))))
+    ''' <summary>A button in a dynamic menu is clicked once the menu is open: the menus holding the controls are opened (OnCreate) first, outer menus before the menus they hold.</summary>
+    Private Sub OpenMenusHolding(ByVal addin As ADXAddinModule, ByVal controls As IEnumerable(Of RibbonControlBase), ByVal window As Object)
+        Dim menus As List(Of ADXRibbonMenu) = FindComponents(Of ADXRibbonMenu)(addin).Where(Function(m) m.Controls.Any(Function(c) controls.Contains(c))).ToList()
+        If menus.Count > 0 Then OpenMenusHolding(addin, menus, window)
+        For Each menu As ADXRibbonMenu In menus
             menu.PerformCreate(window)
         Next
     End Sub
