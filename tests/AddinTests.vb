@@ -375,6 +375,26 @@ Public Class AddinTests
         Assert.Contains(LoadData().Root.Element("records").Elements("LogEntry"), Function(e) CStr(e.Attribute("recordId")) = "1000" AndAlso CStr(e.Attribute("entryData")).EndsWith("2.0"))
     End Sub
 
+    ' "Document" for "Lease agreement" when nobody has it checked out: the add-in asks for its active
+    ' version (2.0, whose content this run's data holds), which the server copies into the Windows
+    ' user's read-only folder (a single sign-on client fetches none), and attaches that copy.
+    <Fact>
+    Public Sub AttachingADocumentNotCheckedOutSendsItsActiveVersion()
+        UseSingleSignOn()
+        Dim bytes = File.ReadAllBytes(_leaseAgreement)
+        ChangeData(Sub(store)
+                       store.Root.Element("nodes").Elements("Document").Single(Function(d) CStr(d.Attribute("id")) = "1000").SetAttributeValue("checkedoutto", 0)
+                       Dim record = store.Root.Element("records").Elements("Document").Single(Function(d) CStr(d.Attribute("id")) = "1000")
+                       record.SetAttributeValue("checkOutToId", Nothing)
+                       record.SetAttributeValue("checkOutPath", Nothing)
+                       store.Root.Element("records").Elements("DocumentVersion").Single(Function(v) CStr(v.Attribute("id")) = "5001").SetAttributeValue("contentPath", "lease-2-0.docx")
+                       store.Root.Element("records").Add(New XElement("DocumentContent", New XAttribute("path", "lease-2-0.docx"), New XAttribute("extension", ".docx"), New XAttribute("content", Convert.ToBase64String(bytes))))
+                   End Sub)
+        Dim output = RunHost("--pick", "Lease agreement", AttachDocumentButtonId)
+        Assert.Contains("attachments: Offer.pdf (300 bytes), Lease agreement.docx (" & bytes.Length & " bytes);", output)
+        Assert.Equal(bytes, File.ReadAllBytes(Path.Combine(_hostDir, "GartaNia", "Read Only", "Lease agreement.docx")))
+    End Sub
+
     ' The same on an appointment: its inspector's "Document" button attaches the document to it.
     <Fact>
     Public Sub AttachingADocumentToAnAppointment()

@@ -23,8 +23,7 @@ Partial Public Class JobHandler
             Case "ServerCacheDocumentSave"
                 Return SaveDocument(FirstObject(P_(p, "document")), caller).ToString()
             Case "ShowActive"
-                ' The document whose active version the client then fetches.
-                Return ObjectAnswer(DocumentRecord(P_(p, "id")))
+                Return ObjectAnswer(ShowActiveVersion(P_(p, "id"), caller))
             Case "DocumentVersion_LoadActive"
                 Return ObjectAnswer(Versions(P_(p, "documentId")).LastOrDefault(Function(v) CStr(v.Attribute("active")) = "1"))
             Case "DocumentVersion_LoadAll"
@@ -192,6 +191,27 @@ Partial Public Class JobHandler
     Private Function NextDocumentId() As Integer
         Return _Data.Nodes.Concat(_Data.Records("RecycleBinItem").Elements()).Where(Function(n) CStr(n.Attribute("nodeType")) = NODETYPE_DOCUMENT.ToString()).
             Select(Function(n) CInt(n.Attribute("id"))).DefaultIfEmpty(0).Max() + 1
+    End Function
+
+    ''' <summary>
+    ''' The document whose active version the client then fetches. A Windows (single sign-on) caller
+    ''' fetches none: the server copies the active version's content into the user's read-only folder
+    ''' (GartaNia\Read Only of the home directory) and names the copy as the document's checkOutPath.
+    ''' </summary>
+    Private Function ShowActiveVersion(ByVal id As String, ByVal caller As CallContext) As XElement
+        Dim record As XElement = DocumentRecord(id)
+        ' The stand-in knows no Windows sign-in: a caller without an account is this machine's user.
+        Dim user As XElement = _Data.FindUser("account", If(caller.UserName = "", Environment.UserName, caller.UserName))
+        Dim home As String = If(user Is Nothing, "", If(CStr(user.Attribute("homeDirectory")), ""))
+        Dim active As XElement = Versions(id).LastOrDefault(Function(v) CStr(v.Attribute("active")) = "1")
+        If caller.WithAuthentication OrElse home = "" OrElse active Is Nothing OrElse String.IsNullOrEmpty(CStr(active.Attribute("contentPath"))) Then Return record
+        Dim content As XElement = ReadPackage(New XElement("DocumentContent", New XAttribute("documentId", id), New XAttribute("versionId", active.Attribute("id").Value)))
+        Dim copy As String = IO.Path.Combine(home, "GartaNia", "Read Only", CStr(record.Attribute("title")) & CStr(record.Attribute("extension")))
+        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(copy))
+        IO.File.WriteAllBytes(copy, Convert.FromBase64String(CStr(content.Attribute("content"))))
+        Dim answer As New XElement(record)
+        answer.SetAttributeValue("checkOutPath", copy)
+        Return answer
     End Function
 
     ''' <summary>The versions of the document, the oldest first.</summary>
