@@ -37,6 +37,8 @@ Public Class AddinTests
     Private Const CheckInButtonId As String = "adxRibbonButton_becfc09cc8fc43128e810ed6b7b84462"
     Private Const SaveAsPdfButtonId As String = "adxRibbonButton_960a2a1fc9ff49af97eb032a5b4e6fa0"
     Private Const DistributionMergeButtonId As String = "adxRibbonButton_62ebd4f9a54f4af49ab11f7d4324814b"
+    Private Const SignWithNemIdButtonId As String = "adxRibbonButton_197fb53b654548738bc322b9b946634a"
+    Private Const PdfUaButtonId As String = "adxRibbonButton_807F4C8791A149CCAAE26D223285746C"
     Private Const Account As String = "demo"
     Private Const Password As String = "Addin-Test-1"
 
@@ -151,8 +153,12 @@ Public Class AddinTests
     Private _hostUser As String
 
     ''' <summary>Runs the host example with args and returns what it printed.</summary>
+    ''' <summary>The host example runs behind the licence checks (AddinTry), in a process of this assembly.</summary>
+    Private _behindLicence As Boolean
+
     Private Function RunHost(ParamArray args As String()) As String
-        Dim start As New ProcessStartInfo("mono", "AddinHost.exe " & String.Join(" ", args.Select(Function(a) """" & a & """"))) With {
+        Dim program = If(_behindLicence, $"""{GetType(AddinTry).Assembly.Location}"" addin ""{_hostDir}"" ", "AddinHost.exe ")
+        Dim start As New ProcessStartInfo("mono", program & String.Join(" ", args.Select(Function(a) """" & a & """"))) With {
             .UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = _hostDir}
         start.EnvironmentVariables("MONO_IOMAP") = "all"
         If _hostUser IsNot Nothing Then start.EnvironmentVariables("USER") = _hostUser
@@ -369,6 +375,26 @@ Public Class AddinTests
         Assert.Contains(LoadData().Root.Element("records").Elements("LogEntry"), Function(e) CStr(e.Attribute("recordId")) = "1000" AndAlso CStr(e.Attribute("entryData")).EndsWith("2.0"))
     End Sub
 
+    ' "Document" for "Lease agreement" when nobody has it checked out: the add-in asks for its active
+    ' version (2.0, whose content this run's data holds), which the server copies into the Windows
+    ' user's read-only folder (a single sign-on client fetches none), and attaches that copy.
+    <Fact>
+    Public Sub AttachingADocumentNotCheckedOutSendsItsActiveVersion()
+        UseSingleSignOn()
+        Dim bytes = File.ReadAllBytes(_leaseAgreement)
+        ChangeData(Sub(store)
+                       store.Root.Element("nodes").Elements("Document").Single(Function(d) CStr(d.Attribute("id")) = "1000").SetAttributeValue("checkedoutto", 0)
+                       Dim record = store.Root.Element("records").Elements("Document").Single(Function(d) CStr(d.Attribute("id")) = "1000")
+                       record.SetAttributeValue("checkOutToId", Nothing)
+                       record.SetAttributeValue("checkOutPath", Nothing)
+                       store.Root.Element("records").Elements("DocumentVersion").Single(Function(v) CStr(v.Attribute("id")) = "5001").SetAttributeValue("contentPath", "lease-2-0.docx")
+                       store.Root.Element("records").Add(New XElement("DocumentContent", New XAttribute("path", "lease-2-0.docx"), New XAttribute("extension", ".docx"), New XAttribute("content", Convert.ToBase64String(bytes))))
+                   End Sub)
+        Dim output = RunHost("--pick", "Lease agreement", AttachDocumentButtonId)
+        Assert.Contains("attachments: Offer.pdf (300 bytes), Lease agreement.docx (" & bytes.Length & " bytes);", output)
+        Assert.Equal(bytes, File.ReadAllBytes(Path.Combine(_hostDir, "GartaNia", "Read Only", "Lease agreement.docx")))
+    End Sub
+
     ' The same on an appointment: its inspector's "Document" button attaches the document to it.
     <Fact>
     Public Sub AttachingADocumentToAnAppointment()
@@ -434,6 +460,32 @@ Public Class AddinTests
         Assert.DoesNotContain("SigningADXWordTaskPane: shown", output)
     End Sub
 
+    ' Publish and sign with NemID, behind the licence checks (the licence's ESigning module; the
+    ' setting EnabledSigningTypes, which this run's data sets to both types): the finish-editing menu's
+    ' signing menu offers it; its click closes the copy, files it as the published version 3.0 and
+    ' leaves the mode (6, NemID) in demo's recently used list for the signing request.
+    <Fact>
+    Public Sub PublishAndSignWithNemIdPublishesTheDocumentForSigning()
+        _behindLicence = True
+        ChangeData(Sub(store) store.Root.Element("settings").Add(New XElement("Value", New XAttribute("setting", 1167), New XAttribute("value", 10317), New XAttribute("userValue", ""), New XAttribute("allowUserSetting", 0))))
+        Dim output = RunHost("--word", "--open", _leaseAgreement, "--login", Account, Password, SignWithNemIdButtonId)
+        Assert.Contains("Click """ & SignWithNemIdButtonId & """: OnClick raised" & vbLf & "Documents open in Word: 0", output)
+        Dim records = LoadData().Root.Element("records")
+        Dim published = records.Elements("DocumentVersion").Last(Function(v) CStr(v.Attribute("documentId")) = "1000")
+        Assert.Equal({"3", "0", "1"}, {CStr(published.Attribute("majorVersion")), CStr(published.Attribute("minorVersion")), CStr(published.Attribute("active"))})
+        Assert.Contains(records.Elements("MostRecentlyUsed"), Function(m) CStr(m.Attribute("recordId")) = "1000" AndAlso CStr(m.Attribute("recordString")) = "6|SilentCheckin")
+    End Sub
+
+    ' PDF/UA, behind the licence checks (the licence's PdfUaSupport module, the Aspose libraries
+    ' licensed): the test form saves a copy of the edited document as PDF and lists the PDF/UA marks.
+    <Fact>
+    Public Sub PdfUaTestListsTheMarksOfTheDocumentSavedAsPdf()
+        _behindLicence = True
+        Dim output = RunHost("--word", "--open", _leaseAgreement, "--login", Account, Password, PdfUaButtonId)
+        Assert.Contains("Click """ & PdfUaButtonId & """: OnClick raised", output)
+        Assert.Matches("Dialog PdfUaTestForm ""PDF/UA - Lease agreement"": .*\[[ x]\] Tagged content", output)
+    End Sub
+
     ' A task pane: once demo is logged on, Word's ribbon shows the phrase library button, whose click
     ' opens the add-in's phrase library pane.
     <Fact>
@@ -444,3 +496,26 @@ Public Class AddinTests
     End Sub
 
 End Class
+
+''' <summary>
+''' The host example begun behind the licence checks, in a process of this assembly (ExplorerTry.Main
+''' with "addin", the host's folder and its arguments): the licence object a check would hand on put in
+''' the licence field of the add-in's MyApplication, the Aspose stand-in in the state a valid licence
+''' file leaves, then the host's own entry point, run from its folder.
+''' </summary>
+Public Module AddinTry
+    Public Function Run(args As String()) As Integer
+        Dim hostDir = args(0)
+        AddHandler AppDomain.CurrentDomain.AssemblyResolve, Function(sender, e)
+                                                                 Dim file = Path.Combine(hostDir, New Reflection.AssemblyName(e.Name).Name & ".dll")
+                                                                 Return If(IO.File.Exists(file), Reflection.Assembly.LoadFrom(file), Nothing)
+                                                             End Function
+        Directory.SetCurrentDirectory(hostDir)
+        For Each field In GetType(GartaNia.Client.Common.MyApplication).GetFields(Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic).Where(Function(f) f.FieldType Is GetType(GartaNia.Fundamentals.Model.License.License))
+            field.SetValue(Nothing, ExplorerTry.MakeLicence())
+        Next
+        Aspose.LicenseState.Licensed = True
+        Dim host = Reflection.Assembly.LoadFrom(Path.Combine(hostDir, "AddinHost.exe"))
+        Return CInt(host.EntryPoint.Invoke(Nothing, New Object() {args.Skip(1).ToArray()}))
+    End Function
+End Module
