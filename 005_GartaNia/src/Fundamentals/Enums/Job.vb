@@ -6785,11 +6785,11 @@ Public Enum Job
     SystemEventDelete = SystemEvent_Delete
     SystemEventSave = SystemEvent_Save
     SystemEventLoadAll = SystemEvent_LoadAll
-    TaskLoadAll = 10724998
-    TaskCheckName = 10724999
-    TaskDelete = 10725000
-    TaskInUse = 10725001
-    TaskSave = 10725002
+    TaskLoadAll = TaskList_LoadAll
+    TaskCheckName = TaskList_CheckName
+    TaskDelete = TaskList_Delete
+    TaskInUse = TaskList_InUse
+    TaskSave = TaskList_Save
     TaskTypeLoadAll = TaskType_LoadAll
     TaskTypeCheckName = TaskType_CheckName
     TaskTypeDelete = TaskType_Delete
