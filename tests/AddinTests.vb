@@ -38,6 +38,7 @@ Public Class AddinTests
     Private Const SaveAsPdfButtonId As String = "adxRibbonButton_960a2a1fc9ff49af97eb032a5b4e6fa0"
     Private Const DistributionMergeButtonId As String = "adxRibbonButton_62ebd4f9a54f4af49ab11f7d4324814b"
     Private Const SignWithNemIdButtonId As String = "adxRibbonButton_197fb53b654548738bc322b9b946634a"
+    Private Const PublishAndSignButtonId As String = "adxRibbonButton_becfc09cc8fc43128e810ed6b7b84463"
     Private Const PdfUaButtonId As String = "adxRibbonButton_807F4C8791A149CCAAE26D223285746C"
     Private Const Account As String = "demo"
     Private Const Password As String = "Addin-Test-1"
@@ -466,14 +467,27 @@ Public Class AddinTests
     ' leaves the mode (6, NemID) in demo's recently used list for the signing request.
     <Fact>
     Public Sub PublishAndSignWithNemIdPublishesTheDocumentForSigning()
+        PublishesForSigning(10317, SignWithNemIdButtonId, "6|SilentCheckin")
+    End Sub
+
+    ' With electronic signing the only type enabled (10315) the menu shows the single "Publish and
+    ' request signing" button, which signs with the first allowed type: the version is published and
+    ' the mode left is 4 (PublishAndSign, electronic).
+    <Fact>
+    Public Sub PublishAndRequestSigningWithOnlyElectronicSigningPublishesForElectronicSigning()
+        PublishesForSigning(10315, PublishAndSignButtonId, "4|SilentCheckin")
+    End Sub
+
+    ''' <summary>Behind the licence checks, EnabledSigningTypes set to signingTypes: button files "Lease agreement" as published 3.0 and leaves mode in demo's recently used list.</summary>
+    Private Sub PublishesForSigning(signingTypes As Integer, button As String, mode As String)
         _behindLicence = True
-        ChangeData(Sub(store) store.Root.Element("settings").Add(New XElement("Value", New XAttribute("setting", 1167), New XAttribute("value", 10317), New XAttribute("userValue", ""), New XAttribute("allowUserSetting", 0))))
-        Dim output = RunHost("--word", "--open", _leaseAgreement, "--login", Account, Password, SignWithNemIdButtonId)
-        Assert.Contains("Click """ & SignWithNemIdButtonId & """: OnClick raised" & vbLf & "Documents open in Word: 0", output)
+        ChangeData(Sub(store) store.Root.Element("settings").Add(New XElement("Value", New XAttribute("setting", 1167), New XAttribute("value", signingTypes), New XAttribute("userValue", ""), New XAttribute("allowUserSetting", 0))))
+        Dim output = RunHost("--word", "--open", _leaseAgreement, "--login", Account, Password, button)
+        Assert.Contains("Click """ & button & """: OnClick raised" & vbLf & "Documents open in Word: 0", output)
         Dim records = LoadData().Root.Element("records")
         Dim published = records.Elements("DocumentVersion").Last(Function(v) CStr(v.Attribute("documentId")) = "1000")
         Assert.Equal({"3", "0", "1"}, {CStr(published.Attribute("majorVersion")), CStr(published.Attribute("minorVersion")), CStr(published.Attribute("active"))})
-        Assert.Contains(records.Elements("MostRecentlyUsed"), Function(m) CStr(m.Attribute("recordId")) = "1000" AndAlso CStr(m.Attribute("recordString")) = "6|SilentCheckin")
+        Assert.Contains(records.Elements("MostRecentlyUsed"), Function(m) CStr(m.Attribute("recordId")) = "1000" AndAlso CStr(m.Attribute("recordString")) = mode)
     End Sub
 
     ' PDF/UA, behind the licence checks (the licence's PdfUaSupport module, the Aspose libraries
