@@ -5,7 +5,7 @@ cd "$(dirname "$0")/.."
 dotnet build GartaNia.sln -nologo -v:q -clp:ErrorsOnly
 runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 rc=0
-MONO_IOMAP=all xvfb-run -a mono "$runner" tests/bin/Debug/GartaNia.Tests.exe -noappdomain -parallel none -xml tests/results.xml || rc=$?
+MONO_IOMAP=all xvfb-run -a -s "-screen 0 1280x900x24" mono "$runner" tests/bin/Debug/GartaNia.Tests.exe -noappdomain -parallel none -xml tests/results.xml || rc=$?
 python3 - <<'PY'
 import xml.etree.ElementTree as ET
 a = ET.parse("tests/results.xml").getroot().find("assembly")

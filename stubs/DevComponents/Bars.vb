@@ -294,9 +294,10 @@ Namespace DevComponents.DotNetBar
                 Dim show = _expanded AndAlso p Is sel
                 If p.Visible <> show Then p.Visible = show
             Next
-            If sel IsNot Nothing AndAlso sel.Dock <> DockStyle.Fill Then
-                sel.Dock = DockStyle.Fill
-                sel.BringToFront()
+            If sel IsNot Nothing Then
+                If sel.Dock <> DockStyle.Fill Then sel.Dock = DockStyle.Fill
+                ' In front of the strip, so that docking lays the strip out first and the panel below it.
+                If Controls.GetChildIndex(sel) <> 0 Then sel.BringToFront()
             End If
         End Sub
 

@@ -1,0 +1,136 @@
+Imports System.Drawing
+Imports System.Reflection
+Imports System.Windows.Forms
+
+''' <summary>
+''' What a user does on the test's screen (Xvfb, 1280x900): mouse clicks and keys sent by xdotool to the
+''' X display, where the program's own windows take them. A control or item is pressed only where a user
+''' could press it: shown, enabled, inside the screen and not covered by another control of its window;
+''' otherwise the press fails with what stands in the way.
+''' </summary>
+Public NotInheritable Class UserInput
+
+    Public Shared ReadOnly ScreenArea As New Rectangle(0, 0, 1280, 900)
+    Private Shared ReadOnly Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
+
+    ''' <summary>Clicks a ribbon, bar or menu item: the control that shows it, or its entry in the open menu of the item it belongs to.</summary>
+    Public Shared Sub Press(item As DevComponents.DotNetBar.BaseItem)
+        Dim view = TryCast(GetType(DevComponents.DotNetBar.BaseItem).GetField("View", Flags).GetValue(item), Control)
+        If view IsNot Nothing AndAlso Not view.IsDisposed AndAlso view.IsHandleCreated AndAlso ShownOnUi(view) Then
+            Press(view)
+            Return
+        End If
+        Dim menu = OpenMenuOf(item)
+        If menu Is Nothing Then Throw New InvalidOperationException($"'{item.Name}' ({item.Text}) is not shown: neither its control nor an open menu holds it")
+        Dim where = CType(menu.Invoke(New Func(Of Object)(Function()
+                                                              Dim entry = EntryOf(menu.Items, item.Text)
+                                                              If entry Is Nothing Then Throw New InvalidOperationException($"the open menu has no entry '{item.Text}'")
+                                                              If Not entry.Enabled Then Throw New InvalidOperationException($"the menu entry '{item.Text}' is disabled")
+                                                              Dim owner = entry.Owner
+                                                              Return owner.PointToScreen(Center(entry.Bounds))
+                                                          End Function)), Point)
+        ClickAt(where)
+    End Sub
+
+    ''' <summary>Clicks the middle of control once a user can.</summary>
+    Public Shared Sub Press(control As Control)
+        ClickAt(PointOf(control, Nothing))
+    End Sub
+
+    ''' <summary>Clicks control at a point of its client area (a row of a grid, a node of a tree ...).</summary>
+    Public Shared Sub ClickAt(control As Control, where As Point, Optional twice As Boolean = False)
+        ClickAt(PointOf(control, where), twice)
+    End Sub
+
+    ''' <summary>Presses keys as xdotool names them ("Return", "ctrl+d", "Delete") in the window that has the focus.</summary>
+    Public Shared Sub Keys(ParamArray keyNames As String())
+        Xdotool("key --delay 60 " & String.Join(" ", keyNames))
+    End Sub
+
+    ''' <summary>Types text into the control that has the focus.</summary>
+    Public Shared Sub Type(text As String)
+        Xdotool("type --delay 30 " & Quote(text))
+    End Sub
+
+    ''' <summary>Clicks into control (a text box ...), selects its text and types text in its place.</summary>
+    Public Shared Sub TypeInto(control As Control, text As String)
+        Press(control)
+        Keys("ctrl+a", "BackSpace")
+        If text <> "" Then Type(text)
+    End Sub
+
+    ''' <summary>The screen point of control (its middle, or where in its client area) after asserting that a user can click there.</summary>
+    Private Shared Function PointOf(control As Control, where As Point?) As Point
+        Return CType(control.Invoke(New Func(Of Object)(Function()
+                                                           If Not control.Visible Then Throw New InvalidOperationException($"'{control.Name}' ({control.Text}) is not visible")
+                                                           If Not control.Enabled Then Throw New InvalidOperationException($"'{control.Name}' ({control.Text}) is disabled")
+                                                           Dim p = control.PointToScreen(If(where, Center(control.ClientRectangle)))
+                                                           If Not ScreenArea.Contains(p) Then Throw New InvalidOperationException($"'{control.Name}' ({control.Text}) lies off the screen at {p}")
+                                                           Dim top = TopControlAt(control.TopLevelControl, p)
+                                                           If top IsNot control AndAlso Not control.Contains(top) Then
+                                                               Throw New InvalidOperationException($"'{control.Name}' ({control.Text}) is covered at {p} by '{top?.Name}' ({top?.GetType().Name} {top?.Text})")
+                                                           End If
+                                                           Return p
+                                                       End Function)), Point)
+    End Function
+
+    ''' <summary>The visible control at a screen point that a click there reaches, front to back, clipped by each parent.</summary>
+    Private Shared Function TopControlAt(parent As Control, p As Point) As Control
+        If parent Is Nothing Then Return Nothing
+        For Each child As Control In parent.Controls
+            If Not child.Visible Then Continue For
+            Dim local = parent.PointToClient(p)
+            If parent.ClientRectangle.Contains(local) AndAlso child.Bounds.Contains(local) Then Return TopControlAt(child, p)
+        Next
+        Return parent
+    End Function
+
+    Private Shared Function ShownOnUi(view As Control) As Boolean
+        Return CBool(view.Invoke(New Func(Of Object)(Function() view.Visible)))
+    End Function
+
+    ''' <summary>The open menu of the nearest pop-up item above item (the item's entry lies in it or in one of its open sub menus).</summary>
+    Private Shared Function OpenMenuOf(item As DevComponents.DotNetBar.BaseItem) As ToolStripDropDown
+        Dim owner = item.Parent
+        While owner IsNot Nothing
+            Dim field = GetType(DevComponents.DotNetBar.PopupItem).GetField("_menu", Flags)
+            If TypeOf owner Is DevComponents.DotNetBar.PopupItem Then
+                Dim menu = TryCast(field.GetValue(owner), ToolStripDropDown)
+                If menu IsNot Nothing AndAlso Not menu.IsDisposed AndAlso CBool(menu.Invoke(New Func(Of Object)(Function() menu.Visible))) Then Return menu
+            End If
+            owner = owner.Parent
+        End While
+        Return Nothing
+    End Function
+
+    Private Shared Function EntryOf(items As ToolStripItemCollection, text As String) As ToolStripItem
+        For Each entry As ToolStripItem In items
+            If entry.Text = text AndAlso entry.Visible Then Return entry
+            Dim menuItem = TryCast(entry, ToolStripMenuItem)
+            If menuItem IsNot Nothing AndAlso menuItem.DropDown.Visible Then
+                Dim inner = EntryOf(menuItem.DropDownItems, text)
+                If inner IsNot Nothing Then Return inner
+            End If
+        Next
+        Return Nothing
+    End Function
+
+    Private Shared Function Center(r As Rectangle) As Point
+        Return New Point(r.X + r.Width \ 2, r.Y + r.Height \ 2)
+    End Function
+
+    Private Shared Sub ClickAt(p As Point, Optional twice As Boolean = False)
+        Xdotool($"mousemove --sync {p.X} {p.Y} click {If(twice, "--repeat 2 --delay 80 ", "")}1")
+    End Sub
+
+    Private Shared Function Quote(text As String) As String
+        Return "'" & text.Replace("'", "'\''") & "'"
+    End Function
+
+    Private Shared Sub Xdotool(arguments As String)
+        Using run = Process.Start(New ProcessStartInfo("/bin/sh", "-c " & Quote("xdotool " & arguments)) With {.UseShellExecute = False})
+            If Not run.WaitForExit(30000) OrElse run.ExitCode <> 0 Then Throw New InvalidOperationException("xdotool " & arguments & " failed")
+        End Using
+        Threading.Thread.Sleep(300)
+    End Sub
+End Class
