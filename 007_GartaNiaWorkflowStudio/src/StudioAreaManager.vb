@@ -312,23 +312,7 @@ Public Class StudioAreaManager
             ' IsNewWorkflow is read after the dialog has had the workflow. Flagged workflows
             ' open in the WPF DesignerWindow, and all others open in DesignWorkflowForm.
             If newWorkflow.IsNewWorkflow Then
-                Dim designer As New DesignerWindow(newWorkflow, My.MyApplication.Provider)
-                designer.GartaniaFields = GetGartaNiaFields(newWorkflow.TableId)
-                designer.ShowDialog()
-
-                ' A workflow id above zero means the workflow was saved. Deleted or unsaved
-                ' workflows are neither listed nor selected.
-                If designer.Workflow.WorkflowId > 0 AndAlso Not designer.IsDeleted Then
-                    If Me.GartaNiaObjectItemPanel.TableId = Me.GartaNiaObjectItemPanel.TableId Then
-                        ' Reloaded before listing, so the grid shows the stored values rather
-                        ' than the in-memory copy.
-                        designer.Workflow.Reload()
-                        AddWorkflow(designer.Workflow, True)
-                    End If
-
-                    SelectedWorkflow = designer.Workflow
-                End If
-
+                CreateNewWorkflowInDesignerWindow(newWorkflow)
             Else
                 Dim workFlowForm As New DesignWorkflowForm(wfNameDlg.Workflow, wfNameDlg.DeleteIfCancel)
                 workFlowForm.ShowDialog()
@@ -352,16 +336,35 @@ Public Class StudioAreaManager
         End If
     End Sub
 
+    ''' <summary>
+    ''' The WPF DesignerWindow (013) on a new workflow flagged IsNewWorkflow, made and shown in a method
+    ''' of its own: a method that names it does not load where WPF is missing (Mono), so CreateNewWorkflow
+    ''' would not run at all.
+    ''' </summary>
+    Private Sub CreateNewWorkflowInDesignerWindow(ByVal newWorkflow As Fundamentals.Model.Workflow.Workflow)
+        Dim designer As New DesignerWindow(newWorkflow, My.MyApplication.Provider)
+        designer.GartaniaFields = GetGartaNiaFields(newWorkflow.TableId)
+        designer.ShowDialog()
+
+        ' A workflow id above zero means the workflow was saved. Deleted or unsaved
+        ' workflows are neither listed nor selected.
+        If designer.Workflow.WorkflowId > 0 AndAlso Not designer.IsDeleted Then
+            If Me.GartaNiaObjectItemPanel.TableId = Me.GartaNiaObjectItemPanel.TableId Then
+                ' Reloaded before listing, so the grid shows the stored values rather
+                ' than the in-memory copy.
+                designer.Workflow.Reload()
+                AddWorkflow(designer.Workflow, True)
+            End If
+
+            SelectedWorkflow = designer.Workflow
+        End If
+    End Sub
+
     Public Sub EditSelectedWorkflow()
         ' Requires a selected workflow. The double-click path calls this only while one is
         ' selected.
         If SelectedWorkflow.IsNewWorkflow Then
-            ' The designer gets a freshly loaded instance. The grid's own instance is reloaded
-            ' afterwards, so the row reflects the saved changes.
-            Dim wf As Fundamentals.Model.Workflow.Workflow = Fundamentals.Model.Workflow.Workflow.LoadById(My.MyApplication.Provider, SelectedWorkflow.WorkflowId, False)
-            Dim designer As New DesignerWindow(wf, My.MyApplication.Provider)
-            designer.GartaniaFields = GetGartaNiaFields(wf.TableId)
-            designer.ShowDialog()
+            EditSelectedWorkflowInDesignerWindow()
         Else
             Dim workFlowForm As New DesignWorkflowForm(SelectedWorkflow.WorkflowId, False)
             workFlowForm.ShowDialog()
@@ -372,6 +375,19 @@ Public Class StudioAreaManager
         StudioDataGridViewX.RefreshGrid(True)
 
 
+    End Sub
+
+    ''' <summary>
+    ''' The WPF DesignerWindow (013) on the selected workflow flagged IsNewWorkflow, in a method of its
+    ''' own so that EditSelectedWorkflow loads where WPF is missing (Mono).
+    ''' </summary>
+    Private Sub EditSelectedWorkflowInDesignerWindow()
+        ' The designer gets a freshly loaded instance. The grid's own instance is reloaded
+        ' afterwards, so the row reflects the saved changes.
+        Dim wf As Fundamentals.Model.Workflow.Workflow = Fundamentals.Model.Workflow.Workflow.LoadById(My.MyApplication.Provider, SelectedWorkflow.WorkflowId, False)
+        Dim designer As New DesignerWindow(wf, My.MyApplication.Provider)
+        designer.GartaniaFields = GetGartaNiaFields(wf.TableId)
+        designer.ShowDialog()
     End Sub
 
     Public Sub EditSelectedWorkflowProperties()
@@ -536,26 +552,34 @@ Public Class StudioAreaManager
         Dim migrationForm As New WorkflowMigrationForm(SelectedWorkflow)
         If migrationForm.ShowDialog() = DialogResult.OK Then
             newWorkflow.Name = migrationForm.WorkflowName
-            ' The designer receives both the source workflow and the new one.
-            Dim designer As New DesignerWindow(SelectedWorkflow, newWorkflow, My.MyApplication.Provider)
-            designer.GartaniaFields = GetGartaNiaFields(SelectedWorkflow.TableId)
-            designer.ShowDialog()
+            MigrateSelectedWorkflowInDesignerWindow(newWorkflow, migrationForm)
+        End If
+    End Sub
 
-            If designer.Workflow.WorkflowId > 0 AndAlso Not designer.IsDeleted Then
-                If migrationForm.CopyPermissions OrElse migrationForm.CopyTypes Then
-                    ' SelectedWorkflow still points at the source workflow here, because the
-                    ' selection only moves to the new one at the end. Copying permissions and
-                    ' types must stay before that reassignment.
-                    Fundamentals.Model.Workflow.Workflow.CopyPermissionAndTypes(MyApplication.Provider, SelectedWorkflow.WorkflowId, designer.Workflow.WorkflowId, migrationForm.CopyPermissions, migrationForm.CopyTypes)
-                End If
+    ''' <summary>
+    ''' The WPF DesignerWindow (013) on the migrated workflow, in a method of its own so that
+    ''' MigrateSelectedWorkflow loads where WPF is missing (Mono).
+    ''' </summary>
+    Private Sub MigrateSelectedWorkflowInDesignerWindow(ByVal newWorkflow As Fundamentals.Model.Workflow.Workflow, ByVal migrationForm As WorkflowMigrationForm)
+        ' The designer receives both the source workflow and the new one.
+        Dim designer As New DesignerWindow(SelectedWorkflow, newWorkflow, My.MyApplication.Provider)
+        designer.GartaniaFields = GetGartaNiaFields(SelectedWorkflow.TableId)
+        designer.ShowDialog()
 
-                If Me.GartaNiaObjectItemPanel.TableId = Me.GartaNiaObjectItemPanel.TableId Then
-                    designer.Workflow.Reload()
-                    AddWorkflow(designer.Workflow, True)
-                End If
-
-                SelectedWorkflow = designer.Workflow
+        If designer.Workflow.WorkflowId > 0 AndAlso Not designer.IsDeleted Then
+            If migrationForm.CopyPermissions OrElse migrationForm.CopyTypes Then
+                ' SelectedWorkflow still points at the source workflow here, because the
+                ' selection only moves to the new one at the end. Copying permissions and
+                ' types must stay before that reassignment.
+                Fundamentals.Model.Workflow.Workflow.CopyPermissionAndTypes(MyApplication.Provider, SelectedWorkflow.WorkflowId, designer.Workflow.WorkflowId, migrationForm.CopyPermissions, migrationForm.CopyTypes)
             End If
+
+            If Me.GartaNiaObjectItemPanel.TableId = Me.GartaNiaObjectItemPanel.TableId Then
+                designer.Workflow.Reload()
+                AddWorkflow(designer.Workflow, True)
+            End If
+
+            SelectedWorkflow = designer.Workflow
         End If
     End Sub
 
