@@ -1,6 +1,7 @@
 ' Stand-in for the item-hosting controls of DevComponents.DotNetBar: Bar, RibbonBar, ItemPanel,
 ' ContextMenuBar, RibbonControl with RibbonTabItem/RibbonPanel, and the docking classes.
-' They lay out the plain controls that their items build, in a FlowLayoutPanel.
+' They lay out the plain controls that their items build, in a FlowLayoutPanel; a ribbon panel lays its bars
+' out in rows, and the ribbon grows to hold them.
 Namespace DevComponents.DotNetBar
 
     ''' <summary>A control that shows a row (or column) of items.</summary>
@@ -50,6 +51,23 @@ Namespace DevComponents.DotNetBar
         ''' <summary>Re-creates the item views after items changed.</summary>
         Public Overridable Sub RecalcLayout()
             ItemHost.Fill(Me, _items)
+        End Sub
+
+        ''' <summary>Whether the shortcut keys of the items are dispatched while the form has the focus.</summary>
+        Friend Overridable ReadOnly Property DispatchesShortcuts As Boolean
+            Get
+                Return Enabled
+            End Get
+        End Property
+
+        Protected Overrides Sub OnHandleCreated(e As EventArgs)
+            MyBase.OnHandleCreated(e)
+            ItemShortcuts.Register(Me)
+        End Sub
+
+        Protected Overrides Sub OnHandleDestroyed(e As EventArgs)
+            ItemShortcuts.Unregister(Me)
+            MyBase.OnHandleDestroyed(e)
         End Sub
     End Class
 
@@ -112,6 +130,57 @@ Namespace DevComponents.DotNetBar
         Public Property ResizeOrderIndex As Integer
         Public Property OverflowButtonText As String = ""
         Public Property ShortcutsEnabled As Boolean = True
+        Private _minimumSize As Size
+        Private _maximumSize As Size
+
+        Public Sub New()
+            WrapContents = True
+        End Sub
+
+        Friend Overrides ReadOnly Property DispatchesShortcuts As Boolean
+            Get
+                Return ShortcutsEnabled AndAlso Enabled
+            End Get
+        End Property
+
+        ''' <summary>In a ribbon panel, kept for the panel, which sizes its bars (the height their items need); elsewhere as for any control.</summary>
+        Public Overrides Property MinimumSize As Size
+            Get
+                Return _minimumSize
+            End Get
+            Set(value As Size)
+                _minimumSize = value
+                If Not TypeOf Parent Is RibbonPanel Then MyBase.MinimumSize = value
+            End Set
+        End Property
+
+        Public Overrides Property MaximumSize As Size
+            Get
+                Return _maximumSize
+            End Get
+            Set(value As Size)
+                _maximumSize = value
+                If Not TypeOf Parent Is RibbonPanel Then MyBase.MaximumSize = value
+            End Set
+        End Property
+
+        Protected Overrides Sub OnParentChanged(e As EventArgs)
+            Dim inPanel = TypeOf Parent Is RibbonPanel
+            MyBase.MinimumSize = If(inPanel, Size.Empty, _minimumSize)
+            MyBase.MaximumSize = If(inPanel, Size.Empty, _maximumSize)
+            MyBase.OnParentChanged(e)
+        End Sub
+
+        ''' <summary>The width the bar's items needed in one row when its ribbon panel last laid it out.</summary>
+        Friend LaidOutNaturalWidth As Integer
+
+        ''' <summary>In a ribbon panel, a bar whose items now need another width or height has the panel lay its bars out again.</summary>
+        Protected Overrides Sub OnLayout(e As LayoutEventArgs)
+            MyBase.OnLayout(e)
+            Dim panel = TryCast(Parent, RibbonPanel)
+            If panel Is Nothing OrElse Not Visible Then Return
+            If BarRows.NaturalWidth(Me, panel.DisplayRectangle.Width) <> LaidOutNaturalWidth OrElse BarRows.HeightAt(Me, Width) <> Height Then panel.PerformLayout()
+        End Sub
 
         ''' <summary>Fits the bar to the size its items need.</summary>
         Public Sub AutoSyncSize()
@@ -124,12 +193,20 @@ Namespace DevComponents.DotNetBar
         End Sub
     End Class
 
-    ''' <summary>A panel of items.</summary>
+    ''' <summary>A panel of items; MultiLine wraps them onto further rows.</summary>
     Public Class ItemPanel
         Inherits ItemControl
 
-        Public Property MultiLine As Boolean
         Public Property ReserveLeftSpace As Boolean
+
+        Public Property MultiLine As Boolean
+            Get
+                Return WrapContents
+            End Get
+            Set(value As Boolean)
+                WrapContents = value
+            End Set
+        End Property
     End Class
 
     ''' <summary>A ribbon tab; selecting it shows its panel.</summary>
@@ -163,11 +240,68 @@ Namespace DevComponents.DotNetBar
         End Sub
     End Class
 
-    ''' <summary>The panel shown by a ribbon tab.</summary>
+    ''' <summary>The panel shown by a ribbon tab; its bars are laid out in rows (BarRows).</summary>
     Public Class RibbonPanel
         Inherits ElementStylePanel
 
         Public Property RibbonTabItem As RibbonTabItem
+        Private ReadOnly _rows As New BarRows
+
+        Public Overrides ReadOnly Property LayoutEngine As Layout.LayoutEngine
+            Get
+                Return _rows
+            End Get
+        End Property
+    End Class
+
+    ''' <summary>
+    ''' Lays the shown bars of a ribbon panel out left to right in their order (top, then left), each as
+    ''' wide as its items need in one row (within the bar's maximum width) or as the rest of the row
+    ''' allows, its items then wrapped onto further rows; the bar's minimum width widens it as far as
+    ''' the row allows. A bar whose widest item does not fit in the rest of the row starts the next row.
+    ''' The ribbon grows to hold the rows.
+    ''' </summary>
+    Friend Class BarRows
+        Inherits Layout.LayoutEngine
+
+        Public Overrides Function Layout(container As Object, e As LayoutEventArgs) As Boolean
+            Dim panel = DirectCast(container, Control)
+            Dim area = panel.DisplayRectangle
+            Dim x = area.Left, y = area.Top, rowHeight = 0
+            For Each bar In panel.Controls.Cast(Of Control)().Where(Function(c) c.Visible).OrderBy(Function(c) c.Top).ThenBy(Function(c) c.Left).ToList()
+                Dim natural = NaturalWidth(bar, area.Width)
+                Dim narrowest = Math.Min(natural, bar.GetPreferredSize(New Size(1, 0)).Width)
+                If x > area.Left AndAlso narrowest > area.Right - x Then
+                    x = area.Left
+                    y += rowHeight
+                    rowHeight = 0
+                End If
+                Dim width = Math.Max(Math.Min(natural, area.Right - x), Math.Min(bar.MinimumSize.Width, area.Right - x))
+                Dim height = HeightAt(bar, width)
+                bar.SetBounds(x, y, width, height)
+                If TypeOf bar Is RibbonBar Then DirectCast(bar, RibbonBar).LaidOutNaturalWidth = natural
+                x += width
+                rowHeight = Math.Max(rowHeight, height)
+            Next
+            Dim ribbon = TryCast(panel.Parent, RibbonControl)
+            If ribbon IsNot Nothing AndAlso panel.Visible Then ribbon.FitPanel(y + rowHeight + panel.Padding.Bottom)
+            Return False
+        End Function
+
+        ''' <summary>The width a bar's items need in one row, within its maximum width and the panel's width.</summary>
+        Friend Shared Function NaturalWidth(bar As Control, panelWidth As Integer) As Integer
+            If Not TypeOf bar Is ItemControl Then Return bar.Width
+            Dim wanted = bar.GetPreferredSize(Size.Empty).Width
+            If bar.MaximumSize.Width > 0 Then wanted = Math.Min(wanted, bar.MaximumSize.Width)
+            Return Math.Max(1, Math.Min(wanted, panelWidth))
+        End Function
+
+        ''' <summary>The height a bar's items need at that width: one row where they fit in it, else wrapped.</summary>
+        Friend Shared Function HeightAt(bar As Control, width As Integer) As Integer
+            If Not TypeOf bar Is ItemControl Then Return bar.Height
+            Dim oneRow = bar.GetPreferredSize(Size.Empty)
+            Return If(width >= oneRow.Width, oneRow.Height, bar.GetPreferredSize(New Size(width, 0)).Height)
+        End Function
     End Class
 
     ''' <summary>A ribbon: a strip of tabs, the quick access items and the panel of the selected tab.</summary>
@@ -298,7 +432,17 @@ Namespace DevComponents.DotNetBar
                 If sel.Dock <> DockStyle.Fill Then sel.Dock = DockStyle.Fill
                 ' In front of the strip, so that docking lays the strip out first and the panel below it.
                 If Controls.GetChildIndex(sel) <> 0 Then sel.BringToFront()
+                If sel.Visible Then sel.PerformLayout()
             End If
+        End Sub
+
+        Private _designedHeight As Integer
+
+        ''' <summary>Makes the ribbon as high as the strip and the rows of the shown panel need, never lower than designed.</summary>
+        Friend Sub FitPanel(panelHeight As Integer)
+            If _designedHeight = 0 Then _designedHeight = Height
+            Dim wanted = Math.Max(_designedHeight, _strip.Height + panelHeight)
+            If wanted <> Height Then Height = wanted
         End Sub
 
         Protected Overrides Sub OnLayout(e As LayoutEventArgs)
@@ -325,6 +469,10 @@ Namespace DevComponents.DotNetBar
     ''' <summary>The strip of a ribbon that shows its tabs and quick access items.</summary>
     Public Class RibbonStrip
         Inherits ItemControl
+
+        Public Sub New()
+            WrapContents = True
+        End Sub
     End Class
 
     ''' <summary>Texts of the ribbon's own menus.</summary>

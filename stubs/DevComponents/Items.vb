@@ -329,7 +329,7 @@ Namespace DevComponents.DotNetBar
         End Function
 
         Protected Overridable Function CreateView() As Control
-            Dim b As New Button With {.AutoSize = True, .FlatStyle = FlatStyle.Flat}
+            Dim b As New ItemButton With {.AutoSize = True, .FlatStyle = FlatStyle.Flat}
             b.FlatAppearance.BorderSize = 0
             AddHandler b.Click, AddressOf ViewClicked
             Return b
@@ -371,10 +371,15 @@ Namespace DevComponents.DotNetBar
             mi.Enabled = Enabled
             mi.ToolTipText = Tooltip
             For Each s In SubItems
-                If s.Visible Then mi.DropDownItems.Add(s.CreateMenuItem())
+                If s.Visible Then mi.DropDownItems.AddRange(s.CreateMenuItems())
             Next
             AddHandler mi.Click, Sub(sender, e) If SubItems.Count = 0 Then RaiseClick()
             Return mi
+        End Function
+
+        ''' <summary>The menu entries that show the item in a menu (a container's items stand in its place).</summary>
+        Friend Overridable Function CreateMenuItems() As ToolStripItem()
+            Return {CreateMenuItem()}
         End Function
 
         Public Overrides Function ToString() As String
@@ -439,7 +444,7 @@ Namespace DevComponents.DotNetBar
                 _menu.Items.Add(New ToolStripControlHost(_container) With {.AutoSize = False, .Size = _container.Size})
             Else
                 For Each s In SubItems
-                    If s.Visible Then _menu.Items.Add(s.CreateMenuItem())
+                    If s.Visible Then _menu.Items.AddRange(s.CreateMenuItems())
                 Next
             End If
             AddHandler _menu.Closed, Sub(sender, e)
@@ -695,12 +700,19 @@ Namespace DevComponents.DotNetBar
             Return New Label With {.AutoSize = True}
         End Function
 
+        ''' <summary>A label in the menu; a click on it closes the menu and raises the item's Click.</summary>
         Friend Overrides Function CreateMenuItem() As ToolStripItem
-            Return New ToolStripLabel(Text) With {.Visible = Visible}
+            Dim entry As New ToolStripLabel(Text) With {.Visible = Visible, .Enabled = Enabled}
+            AddHandler entry.Click, Sub(sender, e)
+                                        Dim menu = TryCast(entry.Owner, ToolStripDropDown)
+                                        If menu IsNot Nothing Then menu.Close(ToolStripDropDownCloseReason.ItemClicked)
+                                        RaiseClick()
+                                    End Sub
+            Return entry
         End Function
     End Class
 
-    ''' <summary>An item that lays out its sub items in a row or a column.</summary>
+    ''' <summary>An item that lays out its sub items in a row or a column (MultiLine wraps them).</summary>
     Public Class ItemContainer
         Inherits ImageItem
 
@@ -725,6 +737,7 @@ Namespace DevComponents.DotNetBar
             View.Enabled = Enabled
             Dim f = DirectCast(View, FlowLayoutPanel)
             f.FlowDirection = If(LayoutOrientation = eOrientation.Vertical, FlowDirection.TopDown, FlowDirection.LeftToRight)
+            f.WrapContents = MultiLine
             ItemHost.Fill(f, SubItems)
             ApplyFixedSize()
         End Sub
@@ -732,6 +745,11 @@ Namespace DevComponents.DotNetBar
         Friend Overrides Function CreateMenuItem() As ToolStripItem
             Dim mi = DirectCast(MyBase.CreateMenuItem(), ToolStripMenuItem)
             Return mi
+        End Function
+
+        ''' <summary>In a menu, the container's shown items take its place.</summary>
+        Friend Overrides Function CreateMenuItems() As ToolStripItem()
+            Return SubItems.Where(Function(s) s IsNot Nothing AndAlso s.Visible).SelectMany(Function(s) s.CreateMenuItems()).ToArray()
         End Function
     End Class
 
@@ -1102,6 +1120,74 @@ Namespace DevComponents.DotNetBar
     ''' <summary>The customize entry of a quick access toolbar.</summary>
     Public Class QatCustomizeItem
         Inherits BaseItem
+    End Class
+
+    ''' <summary>The button that shows an item: a click on it leaves the keyboard focus where it was, as the library's items do.</summary>
+    Friend Class ItemButton
+        Inherits Button
+
+        Public Sub New()
+            SetStyle(ControlStyles.Selectable, False)
+        End Sub
+    End Class
+
+    ''' <summary>
+    ''' Dispatches the items' shortcut keys: a key pressed anywhere in a form raises the Click of the first
+    ''' shown, enabled item with that shortcut in a bar of the form that dispatches shortcuts, and is used up.
+    ''' </summary>
+    Friend Class ItemShortcuts
+        Implements IMessageFilter
+
+        Private Shared ReadOnly _hosts As New List(Of ItemControl)
+        Private Shared _filter As ItemShortcuts
+
+        Friend Shared Sub Register(host As ItemControl)
+            SyncLock _hosts
+                If _filter Is Nothing Then
+                    _filter = New ItemShortcuts
+                    Application.AddMessageFilter(_filter)
+                End If
+                If Not _hosts.Contains(host) Then _hosts.Add(host)
+            End SyncLock
+        End Sub
+
+        Friend Shared Sub Unregister(host As ItemControl)
+            SyncLock _hosts
+                _hosts.Remove(host)
+            End SyncLock
+        End Sub
+
+        Public Function PreFilterMessage(ByRef m As Message) As Boolean Implements IMessageFilter.PreFilterMessage
+            Const WM_KEYDOWN = &H100, WM_SYSKEYDOWN = &H104
+            If m.Msg <> WM_KEYDOWN AndAlso m.Msg <> WM_SYSKEYDOWN Then Return False
+            Dim target = Control.FromHandle(m.HWnd)
+            Dim form = If(target Is Nothing, Nothing, target.FindForm())
+            If form Is Nothing Then Return False
+            Dim shortcut = CType((CType(m.WParam.ToInt32(), Keys) And Keys.KeyCode) Or Control.ModifierKeys, eShortcut)
+            Dim hosts As List(Of ItemControl)
+            SyncLock _hosts
+                hosts = _hosts.ToList()
+            End SyncLock
+            For Each host In hosts
+                If host.IsDisposed OrElse host.FindForm() IsNot form OrElse Not host.DispatchesShortcuts Then Continue For
+                Dim item = WithShortcut(host.Items, shortcut)
+                If item IsNot Nothing Then
+                    item.RaiseClick()
+                    Return True
+                End If
+            Next
+            Return False
+        End Function
+
+        Private Shared Function WithShortcut(items As IEnumerable(Of BaseItem), shortcut As eShortcut) As BaseItem
+            For Each item In items
+                If item Is Nothing OrElse Not item.Visible OrElse Not item.Enabled Then Continue For
+                If item.Shortcuts.Contains(shortcut) Then Return item
+                Dim inner = WithShortcut(item.SubItems, shortcut)
+                If inner IsNot Nothing Then Return inner
+            Next
+            Return Nothing
+        End Function
     End Class
 
     ''' <summary>Plain host logic shared by the controls that show items.</summary>
