@@ -135,18 +135,40 @@ Partial Public Class StudioTests
         Assert.Equal("Step1_ExecuteCode", Assert.Single(draft.WorkflowVersionMethods).MethodName)
     End Sub
 
+    ''' <summary>
+    ''' A double-click on a version 1 workflow's row opens it in the studio's designer window (after its
+    ''' warning); an activity typed into the xoml and Save store the next version as the latest, Exit closes it.
+    ''' </summary>
     <Fact>
-    Public Sub SavingInTheDesignerStoresTheNewVersionAsTheLatest()
-        Dim workflow = Global.GartaNia.Fundamentals.Model.Workflow.Workflow.LoadById(_provider, 1, False)
-        Dim draft = Factory.CreateNewVersion(_provider, workflow)
-        Dim edited = Text.Encoding.UTF8.GetString(draft.XomlFile).Replace("Step1", "Step2")
-        SaveInDesigner(workflow, draft, edited)
+    Public Sub DoubleClickOnAWorkflowOpensItInTheDesignerWhereSaveStoresTheNextVersion()
+        Const addedStep = "<CodeActivity x:Name=""Step2"" />"
+        InStudio(Sub(studio)
+                     WhenShown("Form", Sub(box) UserInput.Press(Find(Of Button)(box, "save")))
+                     WhenShown("DesignWorkflowForm", Sub(form)
+                                                         ' Before the closing tag of the workflow.
+                                                         UserInput.Press(FindControl(Of TextBox)(form))
+                                                         UserInput.Keys("ctrl+End")
+                                                         UserInput.Keys(Enumerable.Repeat("Left", "</SequentialWorkflowActivity>".Length).ToArray())
+                                                         UserInput.Type(addedStep)
+                                                         Settle()
+                                                         UserInput.Press(FindItem(form, "SaveButtonItem"))
+                                                         Settle()
+                                                         UserInput.Press(DirectCast(Member(form, "Office2007StartButton"), DevComponents.DotNetBar.BaseItem))
+                                                         Settle()
+                                                         UserInput.Press(DirectCast(Member(form, "ExitButtonItem"), DevComponents.DotNetBar.BaseItem))
+                                                         Settle()
+                                                     End Sub)
+                     Dim grid = Find(Of DataGridView)(studio, "CustomDataGridViewX")
+                     Dim row = grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) DirectCast(r.DataBoundItem, WorkflowSearchResultItem).WorkflowId = 1)
+                     Dim cell = grid.GetCellDisplayRectangle(row.Cells.Cast(Of DataGridViewCell)().First(Function(c) c.Visible AndAlso c.ColumnIndex > 0).ColumnIndex, row.Index, True)
+                     UserInput.ClickAt(grid, New Drawing.Point(cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2), twice:=True)
+                     Settle()
+                 End Sub)
 
         Dim latest = WorkflowVersion.LoadLatestVersion(_provider, 1)
-        Assert.Equal(draft.WorkflowVersionId, latest.WorkflowVersionId)
         Assert.Equal(2, latest.Version)
         Assert.False(latest.Published)
-        Assert.Equal(edited, Text.Encoding.UTF8.GetString(latest.XomlFile))
+        Assert.Contains("<CodeActivity x:Name=""Step1"" />" & addedStep & "</SequentialWorkflowActivity>", Text.Encoding.UTF8.GetString(latest.XomlFile))
         Assert.Equal(2, Global.GartaNia.Fundamentals.Model.Workflow.Workflow.LoadById(_provider, 1, False).WorkflowVersions.Count)
     End Sub
 
@@ -156,7 +178,8 @@ Partial Public Class StudioTests
     Public Sub NewVersionKeepsItsOwnCopiesOfThePropertiesAndMethods()
         Dim workflow = Global.GartaNia.Fundamentals.Model.Workflow.Workflow.LoadById(_provider, 1, False)
         Dim draft = Factory.CreateNewVersion(_provider, workflow)
-        SaveInDesigner(workflow, draft, Text.Encoding.UTF8.GetString(draft.XomlFile))
+        ' A line break before the activity: Save is enabled once the xoml has changed.
+        SaveInDesigner(workflow, draft, Text.Encoding.UTF8.GetString(draft.XomlFile).Replace("><CodeActivity", ">" & vbLf & "<CodeActivity"))
 
         Dim saved = Assert.Single(WorkflowVersionProperty.LoadByWorkflowVersionId(_provider, draft.WorkflowVersionId))
         Assert.Equal("approverId", saved.Name)
@@ -289,12 +312,22 @@ Partial Public Class StudioTests
     Private Shared Function RunDialog(dialog As Form, user As Action) As DialogResult
         AddHandler dialog.Shown, Sub()
                                      user()
-                                     Find(Of Button)(dialog, "OkButtonX").PerformClick()
+                                     UserInput.Press(Find(Of Button)(dialog, "OkButtonX"))
+                                     Settle()
                                      ' A dialog that refuses its values is closed, so that the test ends.
                                      If dialog.DialogResult <> DialogResult.OK Then dialog.DialogResult = DialogResult.Cancel
                                  End Sub
         Return dialog.ShowDialog()
     End Function
+
+    ''' <summary>Lets the windows take the clicks and keys the user gave.</summary>
+    Private Shared Sub Settle()
+        Dim until = DateTime.Now.AddMilliseconds(500)
+        Do
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop While DateTime.Now < until
+    End Sub
 
     Private Shared Function Find(Of T As Control)(parent As Control, name As String) As T
         Return DirectCast(parent.Controls.Find(name, True).Single(), T)
@@ -328,7 +361,8 @@ Partial Public Class StudioTests
             form.Show() : Application.DoEvents()
             Dim editor = FindControl(Of TextBox)(form)
             editor.Text = xoml
-            FindItem(form, "SaveButtonItem").RaiseClick()
+            UserInput.Press(FindItem(form, "SaveButtonItem"))
+            Settle()
             form.SilentClose = True
             form.Close()
         End Using
