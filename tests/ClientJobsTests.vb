@@ -131,13 +131,13 @@ Public Class ClientJobsTests
         End Sub
     End Class
 
-    ''' <summary>Types the old password and the new one twice into the form, then clicks Save.</summary>
+    ''' <summary>Types the old password and the new one twice into the form, then clicks Save (its click is taken when the form's messages are pumped).</summary>
     Private Shared Sub ChangePassword(form As Global.GartaNia.Client.EditCurrentUserPasswordForm, oldPassword As String, newPassword As String)
         Member(Of Windows.Forms.Control)(form, "OldPasswordTextBox").Text = oldPassword
         Dim boxes = Member(Of Windows.Forms.Control)(form, "PasswordControl1").Controls.OfType(Of Windows.Forms.TextBox)().ToList()
         boxes(0).Text = newPassword
         boxes(1).Text = newPassword
-        Member(Of DevComponents.DotNetBar.ButtonItem)(form, "SaveButtonItem").RaiseClick()
+        UserInput.Press(Member(Of DevComponents.DotNetBar.ButtonItem)(form, "SaveButtonItem"))
     End Sub
 
     ''' <summary>
@@ -222,7 +222,7 @@ Public Class ClientJobsTests
                 Sub(form, pump)
                     shownOld = Member(Of Windows.Forms.Control)(form, "OldHDTextBox").Text
                     Member(Of Windows.Forms.Control)(form, "NewHDTextBox").Text = folder
-                    Member(Of DevComponents.DotNetBar.ButtonItem)(form, "SaveButtonItem").RaiseClick()
+                    UserInput.Press(Member(Of DevComponents.DotNetBar.ButtonItem)(form, "SaveButtonItem"))
                     closedAfterSave = pump(5, Function() Not form.Visible)
                 End Sub)
 
@@ -236,13 +236,14 @@ Public Class ClientJobsTests
     ' ---- the rules these jobs rest on ----
 
     ''' <summary>
-    ''' A new password whose repetition differs is refused at the password field, though the
-    ''' current password is right: the form stays open and the stored password is unchanged.
+    ''' A new password whose repetition differs can't be saved, though the current password is right: Save
+    ''' stays disabled (the user's click on it is refused), the form stays open and the stored password is
+    ''' unchanged.
     ''' </summary>
     <Fact>
     Public Sub ChangePassword_RefusesANewPasswordWhoseRepetitionDiffers()
         SignIn("demo", "demo")
-        Dim refusedError As String = Nothing
+        Dim refusedClick As Exception = Nothing
         Dim stayedOpen As Boolean
         RunForm(Function() New Global.GartaNia.Client.EditCurrentUserPasswordForm(),
                 Sub(form, pump)
@@ -250,14 +251,13 @@ Public Class ClientJobsTests
                     Dim boxes = Member(Of Windows.Forms.Control)(form, "PasswordControl1").Controls.OfType(Of Windows.Forms.TextBox)().ToList()
                     boxes(0).Text = "Fresh-Pass-42"
                     boxes(1).Text = "Fresh-Pass-43"
-                    Member(Of DevComponents.DotNetBar.ButtonItem)(form, "SaveButtonItem").RaiseClick()
+                    refusedClick = Record.Exception(Sub() UserInput.Press(Member(Of DevComponents.DotNetBar.ButtonItem)(form, "SaveButtonItem")))
                     pump(1, Function() False)
                     stayedOpen = form.Visible
-                    refusedError = Member(Of Windows.Forms.ErrorProvider)(form, "ErrorProvider1").GetError(Member(Of Windows.Forms.Control)(form, "PasswordControl1"))
                 End Sub)
 
+        Assert.EndsWith("is disabled", refusedClick.GetBaseException().Message)
         Assert.True(stayedOpen)
-        Assert.False(String.IsNullOrEmpty(refusedError))
         Assert.NotNull(Users.User.LoadByPassword(Anonymous(), "demo", "demo", ""))
         Assert.Null(Users.User.LoadByPassword(Anonymous(), "demo", "Fresh-Pass-42", ""))
     End Sub
@@ -273,7 +273,7 @@ Public Class ClientJobsTests
         RunForm(Function() New Global.GartaNia.Client.EditCurrentUserHDForm(),
                 Sub(form, pump)
                     Member(Of Windows.Forms.Control)(form, "NewHDTextBox").Text = "   "
-                    Member(Of DevComponents.DotNetBar.ButtonItem)(form, "SaveButtonItem").RaiseClick()
+                    UserInput.Press(Member(Of DevComponents.DotNetBar.ButtonItem)(form, "SaveButtonItem"))
                     pump(1, Function() False)
                     stayedOpen = form.Visible
                     refusedError = Member(Of Windows.Forms.ErrorProvider)(form, "ErrorProvider1").GetError(Member(Of Windows.Forms.Control)(form, "NewHDTextBox"))
@@ -312,13 +312,17 @@ Public Class ClientJobsTests
                     Dim grid = Member(Of Windows.Forms.DataGridView)(editor, "RelatedSynonymsGrid")
                     shown = grid.Rows.Cast(Of Windows.Forms.DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)).ToArray()
                     grid.Rows(0).Cells(0).Value = " vehicle "
-                    Member(Of DevComponents.DotNetBar.ButtonItem)(editor, "AddButton").RaiseClick()
+                    Dim rows = grid.Rows.Count
+                    UserInput.Press(Member(Of DevComponents.DotNetBar.ButtonItem)(editor, "AddButton"))
+                    pump(5, Function() grid.Rows.Count > rows)
                     grid.EndEdit()
                     grid.Rows(2).Cells(0).Value = "lorry"
                     For Each row As Windows.Forms.DataGridViewRow In grid.Rows
                         row.Selected = (row.Index = 1)
                     Next
-                    Member(Of DevComponents.DotNetBar.ButtonItem)(editor, "DeleteButton").RaiseClick()
+                    rows = grid.Rows.Count
+                    UserInput.Press(Member(Of DevComponents.DotNetBar.ButtonItem)(editor, "DeleteButton"))
+                    pump(5, Function() grid.Rows.Count < rows)
                     valid = editor.Validate()
                 End Sub)
 

@@ -20,11 +20,20 @@ Partial Public Class StudioTests
         Dim link = Path.Combine(Global.GartaNia.GartaNiaEnvironments.GetInstance.GetGartaNiaInstanceDataPath(Global.GartaNia.GartaNiaDataFolder.Temp), "locate.dno")
         If File.Exists(link) Then File.Delete(link)
         InStudio(Sub(studio)
-                     studio.MainRibbonControl.SelectedRibbonTabItem = studio.MonitorRibbonTabItem
-                     studio.RefreshButtonItem.RaiseClick()
+                     Click(studio.MonitorRibbonTabItem)
+                     Click(studio.RefreshButtonItem)
                      SelectInstance(studio.MonitorArea, 1)
                      Assert.True(studio.MonitorLocateButtonItem.Enabled)
-                     Assert.Throws(Of System.ComponentModel.Win32Exception)(Sub() studio.MonitorLocateButtonItem.RaiseClick())
+                     ' The click's job ends in Process.Start's exception, which the window's thread hands on.
+                     Dim failure As Exception = Nothing
+                     Dim caught As Threading.ThreadExceptionEventHandler = Sub(sender, e) failure = e.Exception
+                     AddHandler Application.ThreadException, caught
+                     Try
+                         Click(studio.MonitorLocateButtonItem)
+                     Finally
+                         RemoveHandler Application.ThreadException, caught
+                     End Try
+                     Assert.IsType(Of System.ComponentModel.Win32Exception)(failure)
                  End Sub)
         Dim item = XElement.Load(link).Element("item")
         Assert.Equal({"2026-0001-1", "1000", "Document"}, {CStr(item.Attribute("number")), CStr(item.Attribute("recordId")), CStr(item.Attribute("type"))})
@@ -55,8 +64,8 @@ Partial Public Class StudioTests
             [Shared].GartaNiaWebServerUrl = _url & "/GartaNia/GartaNiaWebServer/Service.asmx"
             Using watchdog As New Threading.Timer(Sub(state) [Shared].CustomWebServerUrl = String.Empty, Nothing, 60000, Threading.Timeout.Infinite)
                 InStudio(Sub(studio)
-                             studio.MainRibbonControl.SelectedRibbonTabItem = studio.MonitorRibbonTabItem
-                             studio.RefreshButtonItem.RaiseClick()
+                             Click(studio.MonitorRibbonTabItem)
+                             Click(studio.RefreshButtonItem)
                              listed = Instances(studio.MonitorArea)
                          End Sub)
             End Using
@@ -84,7 +93,7 @@ Partial Public Class StudioTests
         Dim kinds = {TableId.File, TableId.Company, TableId.Person, TableId.FormData, TableId.Notification}
         Dim shown As New List(Of String)
         InStudio(Sub(studio)
-                     studio.MainRibbonControl.SelectedRibbonTabItem = studio.EventManagerRibbonTabItem
+                     Click(studio.EventManagerRibbonTabItem)
                      Dim area = studio.EventManagerAreaManager
                      Dim events = DirectCast(Member(area.EventWorkflowReferences, "SystemEventsListView"), ListView)
                      Dim workflows = DirectCast(Member(area.EventWorkflowReferences, "WorkflowsListView"), ListView)
@@ -105,8 +114,8 @@ Partial Public Class StudioTests
                              End If
                          Next
                          If pass = "link" Then
-                             studio.EventManagerSaveButtonItem.RaiseClick()
-                             studio.EventManagerUndoButtonItem.RaiseClick()
+                             Click(studio.EventManagerSaveButtonItem)
+                             Click(studio.EventManagerUndoButtonItem)
                          End If
                      Next
                  End Sub)

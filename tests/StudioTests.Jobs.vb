@@ -15,25 +15,25 @@ Partial Public Class StudioTests
         InStudio(Sub(studio)
                      SelectWorkflow(studio, "Contract approval")
                      ' The copy of a version 1 workflow is confirmed first, then named.
-                     WhenShown("Form", Sub(box) Find(Of Button)(box, "save").PerformClick())
+                     WhenShown("Form", Sub(box) UserInput.Press(Find(Of Button)(box, "save")))
                      WhenShown("NewNameSelection", Sub(dialog)
                                                        Find(Of TextBox)(dialog, "NameTextBoxTrim").Text = "Contract approval 2"
-                                                       Find(Of Button)(dialog, "OKButtonX").PerformClick()
+                                                       UserInput.Press(Find(Of Button)(dialog, "OKButtonX"))
                                                    End Sub)
-                     studio.CopyWorkflowButtonItem.RaiseClick()
+                     Click(studio.CopyWorkflowButtonItem)
                      Assert.Equal("Contract approval 2", studio.WorkflowAreaManager.SelectedWorkflow.Name)
 
                      ' Saving a version 1 workflow's properties is confirmed too.
                      WhenShown("WorkflowEditField", Sub(dialog)
                                                         Find(Of TextBox)(dialog, "DescriptionTextBox").Text = "Approval of a changed contract"
-                                                        Find(Of Button)(dialog, "CreateButtonX").PerformClick()
+                                                        UserInput.Press(Find(Of Button)(dialog, "CreateButtonX"))
                                                     End Sub)
-                     WhenShown("Form", Sub(box) Find(Of Button)(box, "save").PerformClick())
-                     studio.EditPropertiesButtonItem.RaiseClick()
+                     WhenShown("Form", Sub(box) UserInput.Press(Find(Of Button)(box, "save")))
+                     Click(studio.EditPropertiesButtonItem)
 
                      SelectWorkflow(studio, "Invoice review")
                      WhenShown("MessageBoxForm", Sub(box) ClickButton(box, "Yes"))
-                     studio.DeleteWorkflowButtonItem.RaiseClick()
+                     Click(studio.DeleteWorkflowButtonItem)
                      Assert.DoesNotContain("Invoice review", Listed(studio))
                      ' Shown again after a refresh: the list as the panel loads it anew.
                      studio.WorkflowAreaManager.GartaNiaObjectItemPanel.TableId = TableId.File
@@ -55,18 +55,18 @@ Partial Public Class StudioTests
                      WhenShown("PermissionList", Sub(dialog)
                                                      permissions = String.Join(", ", FindOf(Of DataGridView)(dialog).Rows.Cast(Of DataGridViewRow)().
                                                                                Select(Function(row) CStr(row.Cells("Name").Value) & " " & CStr(row.Cells("RoleName").Value)))
-                                                     DirectCast(dialog.AcceptButton, Button).PerformClick()
+                                                     UserInput.Press(DirectCast(dialog.AcceptButton, Button))
                                                  End Sub)
-                     studio.StudioPermissionsButtonItem.RaiseClick()
+                     Click(studio.StudioPermissionsButtonItem)
 
                      Assert.True(studio.ManageRelatedTypesButtonItem.Enabled)
                      WhenShown("MultipleItemsSelectionDialog`1", Sub(dialog)
                                                                      Dim types = FindOf(Of CheckedListBox)(dialog)
                                                                      related = String.Join(", ", types.CheckedItems.Cast(Of String)())
                                                                      types.SetItemChecked(types.Items.IndexOf("General document"), False)
-                                                                     DirectCast(dialog.AcceptButton, Button).PerformClick()
+                                                                     UserInput.Press(DirectCast(dialog.AcceptButton, Button))
                                                                  End Sub)
-                     studio.ManageRelatedTypesButtonItem.RaiseClick()
+                     Click(studio.ManageRelatedTypesButtonItem)
                  End Sub)
         Assert.Equal("Demo User Workflow designer", permissions)
         ' The dialog shows the type related before checked.
@@ -81,15 +81,15 @@ Partial Public Class StudioTests
             InStudio(Sub(studio)
                          SelectWorkflow(studio, "Contract approval")
                          WhenShown("DialogForm", Sub(dialog) ChooseFile(dialog, file))
-                         studio.ExportWorkflowButtonItem.RaiseClick()
+                         Click(studio.ExportWorkflowButtonItem)
 
                          ' The name is in use: the import asks for another.
                          WhenShown("DialogForm", Sub(dialog) ChooseFile(dialog, file))
                          WhenShown("ImportWorkflowNewName", Sub(dialog)
                                                                 Find(Of TextBox)(dialog, "NameTextBoxTrim").Text = "Contract approval (imported)"
-                                                                Find(Of Button)(dialog, "OKButtonX").PerformClick()
+                                                                UserInput.Press(Find(Of Button)(dialog, "OKButtonX"))
                                                             End Sub)
-                         studio.ImportWorkflowButtonItem.RaiseClick()
+                         Click(studio.ImportWorkflowButtonItem)
                          Assert.Contains("Contract approval (imported)", Listed(studio))
                      End Sub)
             Dim imported = Global.GartaNia.Fundamentals.Model.Workflow.Workflow.LoadByTableId(_provider, TableId.Document, False).Single(Function(w) w.Name = "Contract approval (imported)")
@@ -126,7 +126,7 @@ Partial Public Class StudioTests
     Public Sub EventManagerLinksAWorkflowToAnEventForATypeAndSavesIt()
         Dim before As String = Nothing, after As String = Nothing
         InStudio(Sub(studio)
-                     studio.MainRibbonControl.SelectedRibbonTabItem = studio.EventManagerRibbonTabItem
+                     Click(studio.EventManagerRibbonTabItem)
                      Dim references = studio.EventManagerAreaManager.EventWorkflowReferences
                      Dim events = DirectCast(Member(references, "SystemEventsListView"), ListView)
                      Dim workflows = DirectCast(Member(references, "WorkflowsListView"), ListView)
@@ -142,9 +142,9 @@ Partial Public Class StudioTests
                      types.Items(0).Checked = False
                      Item(types, "General document").Checked = True
                      Assert.True(studio.EventManagerSaveButtonItem.Enabled)
-                     studio.EventManagerSaveButtonItem.RaiseClick()
+                     Click(studio.EventManagerSaveButtonItem)
                      ' Refresh: the links as the server gives them back.
-                     studio.EventManagerUndoButtonItem.RaiseClick()
+                     Click(studio.EventManagerUndoButtonItem)
                      Item(events, "Document changed").Selected = True
                      Item(workflows, "Invoice review").Selected = True
                      after = Checked(workflows) & " / " & Checked(types)
@@ -160,7 +160,7 @@ Partial Public Class StudioTests
     Public Sub EventManagerUndoDiscardsAnUnsavedLink()
         Dim undone As String = Nothing, saveEnabled As Boolean = True
         InStudio(Sub(studio)
-                     studio.MainRibbonControl.SelectedRibbonTabItem = studio.EventManagerRibbonTabItem
+                     Click(studio.EventManagerRibbonTabItem)
                      Dim references = studio.EventManagerAreaManager.EventWorkflowReferences
                      Dim events = DirectCast(Member(references, "SystemEventsListView"), ListView)
                      Dim workflows = DirectCast(Member(references, "WorkflowsListView"), ListView)
@@ -168,7 +168,7 @@ Partial Public Class StudioTests
                      Item(workflows, "Invoice review").Selected = True
                      Item(workflows, "Invoice review").Checked = True
                      ' The refresh button is Undo while there are changes.
-                     studio.EventManagerUndoButtonItem.RaiseClick()
+                     Click(studio.EventManagerUndoButtonItem)
                      saveEnabled = studio.EventManagerSaveButtonItem.Enabled
                      Item(events, "Document changed").Selected = True
                      undone = Checked(workflows)
@@ -186,13 +186,13 @@ Partial Public Class StudioTests
         Global.GartaNia.Workflow.ActivitiesV1.WebService.Shared.GartaNiaWebServerUrl = _url & "/GartaNia/GartaNiaWebServer/Service.asmx"
         Dim listed As String = Nothing, counts As String = Nothing, completed As String = Nothing
         InStudio(Sub(studio)
-                     studio.MainRibbonControl.SelectedRibbonTabItem = studio.MonitorRibbonTabItem
+                     Click(studio.MonitorRibbonTabItem)
                      Dim monitor = studio.MonitorArea
-                     studio.RefreshButtonItem.RaiseClick()
+                     Click(studio.RefreshButtonItem)
                      listed = Instances(monitor)
                      counts = String.Join(" /", monitor.InstanceDataGridViewX.ItemsInformationItemContainer.SubItems.Cast(Of DevComponents.DotNetBar.BaseItem)().Skip(1).Select(Function(label) label.Text))
                      monitor.InstanceFilterControl.CurrentState = Global.GartaNia.Fundamentals.Enums.Workflow.WorkflowInstanceState.Completed
-                     Find(Of Button)(monitor.InstanceFilterControl, "SearchButtonX").PerformClick()
+                     Click(Find(Of Button)(monitor.InstanceFilterControl, "SearchButtonX"))
                      completed = Instances(monitor)
                  End Sub)
         Assert.Equal("Floor plan Contract approval NotStarted, Lease agreement Contract approval Executing, Floor plan Invoice review Completed", listed)
@@ -205,21 +205,21 @@ Partial Public Class StudioTests
         Global.GartaNia.Workflow.ActivitiesV1.WebService.Shared.GartaNiaWebServerUrl = _url & "/GartaNia/GartaNiaWebServer/Service.asmx"
         Dim aborted As String = Nothing, polling As Boolean, stopped As Boolean
         InStudio(Sub(studio)
-                     studio.MainRibbonControl.SelectedRibbonTabItem = studio.MonitorRibbonTabItem
+                     Click(studio.MonitorRibbonTabItem)
                      Dim monitor = studio.MonitorArea
-                     studio.RefreshButtonItem.RaiseClick()
+                     Click(studio.RefreshButtonItem)
                      SelectInstance(monitor, 3)
                      Assert.True(studio.MonitorAbortButtonItem.Enabled)
                      ' Not started: aborted without a question, the list loaded again.
-                     studio.MonitorAbortButtonItem.RaiseClick()
+                     Click(studio.MonitorAbortButtonItem)
                      aborted = Instances(monitor)
                      ' A running one: asked first, then its abort is queued as an event to be sent to it.
                      SelectInstance(monitor, 1)
                      WhenShown("MessageBoxForm", Sub(box) ClickButton(box, "Yes"))
-                     studio.MonitorAbortButtonItem.RaiseClick()
-                     studio.StartButtonItem.RaiseClick()
+                     Click(studio.MonitorAbortButtonItem)
+                     Click(studio.StartButtonItem)
                      polling = studio.Timer.Enabled AndAlso studio.StopButtonItem.Enabled AndAlso Not studio.StartButtonItem.Enabled
-                     studio.StopButtonItem.RaiseClick()
+                     Click(studio.StopButtonItem)
                      stopped = Not studio.Timer.Enabled AndAlso studio.StartButtonItem.Enabled
                  End Sub)
         Assert.Contains("Floor plan Contract approval Aborted", aborted)
@@ -235,9 +235,9 @@ Partial Public Class StudioTests
         Global.GartaNia.Workflow.ActivitiesV1.WebService.Shared.GartaNiaWebServerUrl = _url & "/GartaNia/GartaNiaWebServer/Service.asmx"
         Dim events As String = Nothing, allEvents As String = Nothing, shownError As String = Nothing, tracking As String = Nothing
         InStudio(Sub(studio)
-                     studio.MainRibbonControl.SelectedRibbonTabItem = studio.MonitorRibbonTabItem
+                     Click(studio.MonitorRibbonTabItem)
                      Dim monitor = studio.MonitorArea
-                     studio.RefreshButtonItem.RaiseClick()
+                     Click(studio.RefreshButtonItem)
                      SelectInstance(monitor, 1)
                      Dim eventsOf = Function(dialog As Form) String.Join(", ", Find(Of DataGridView)(dialog, "EventsGrid").Rows.Cast(Of DataGridViewRow)().
                                                                               Select(Function(row) CStr(row.Cells("EventNumberColumn").Value) & " " & CStr(row.Cells("EventWfInstanceColumn").Value)))
@@ -245,17 +245,17 @@ Partial Public Class StudioTests
                                                          events = eventsOf(dialog)
                                                          dialog.Close()
                                                      End Sub)
-                     studio.MonitorEventsToBeSentButtonItem.RaiseClick()
+                     Click(studio.MonitorEventsToBeSentButtonItem)
                      WhenShown("EventsToBeSentForm", Sub(dialog)
                                                          allEvents = eventsOf(dialog)
                                                          dialog.Close()
                                                      End Sub)
-                     studio.MonitorEventsToBeSentAllButtonItem.RaiseClick()
+                     Click(studio.MonitorEventsToBeSentAllButtonItem)
                      WhenShown("ErrorForm", Sub(dialog)
                                                 shownError = FindOf(Of TextBox)(dialog).Text
                                                 dialog.Close()
                                             End Sub)
-                     studio.MonitorErrorButtonItem.RaiseClick()
+                     Click(studio.MonitorErrorButtonItem)
                      ' Tracking info can be asked for; its job (ShowTrackingInformation) names 013's WPF window, which Mono cannot load.
                      tracking = studio.MonitorTrackingInfoButtonItem.Enabled.ToString()
                  End Sub)
@@ -287,10 +287,10 @@ Partial Public Class StudioTests
             InStudio(Sub(studio)
                          WhenShown("WorkflowEditField", Sub(dialog)
                                                             Dim create = Find(Of Button)(dialog, "CreateButtonX")
-                                                            create.PerformClick()
+                                                            Click(create)
                                                             createEnabled = create.Enabled
                                                             nameError = DirectCast(Member(dialog, "ErrorProvider"), ErrorProvider).GetError(Find(Of Control)(dialog, "WFNameTextBox"))
-                                                            Find(Of Button)(dialog, "CancelButtonX").PerformClick()
+                                                            UserInput.Press(Find(Of Button)(dialog, "CancelButtonX"))
                                                         End Sub)
                          ' The New button's job (StudioAreaManager.CreateNewWorkflow) names 013's WPF DesignerWindow,
                          ' which Mono cannot load: its name dialog is opened as that job opens it.
@@ -305,7 +305,7 @@ Partial Public Class StudioTests
                                                          importMessage = CStr(Member(box, "msgbox_text"))
                                                          ClickButton(box, "OK")
                                                      End Sub)
-                         studio.ImportWorkflowButtonItem.RaiseClick()
+                         Click(studio.ImportWorkflowButtonItem)
                      End Sub)
         Finally
             IO.File.Delete(file)
@@ -340,7 +340,7 @@ Partial Public Class StudioTests
     End Function
 
     Private Shared Sub ClickButton(form As Form, text As String)
-        AllControls(form).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = text).PerformClick()
+        UserInput.Press(AllControls(form).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = text))
     End Sub
 
     Private Shared Function FindOf(Of T As Control)(parent As Control) As T
@@ -351,11 +351,31 @@ Partial Public Class StudioTests
         Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
     End Function
 
-    ''' <summary>The file name typed into Mono's file dialog, its Open/Save button clicked.</summary>
+    ''' <summary>The file name put into Mono's file dialog, its Open/Save button clicked.</summary>
     Private Shared Sub ChooseFile(dialogForm As Form, fileName As String)
         Dim fileDialog = Member(dialogForm, "owner")
         DirectCast(Member(fileDialog, "fileNameComboBox"), ComboBox).Text = fileName
-        GetType(FileDialog).GetMethod("OnClickOpenSaveButton", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(fileDialog, {Nothing, EventArgs.Empty})
+        UserInput.Press(DirectCast(Member(fileDialog, "openSaveButton"), Button))
+    End Sub
+
+    ''' <summary>Clicks the ribbon item (a button, a tab) on the screen as a user does; the studio then does what the click starts (the windows it opens answered meanwhile).</summary>
+    Private Shared Sub Click(item As DevComponents.DotNetBar.BaseItem)
+        UserInput.Press(item)
+        Settle()
+    End Sub
+
+    ''' <summary>Clicks the control on the screen as a user does and lets the window do what the click starts.</summary>
+    Private Shared Sub Click(control As Control)
+        UserInput.Press(control)
+        Settle()
+    End Sub
+
+    ''' <summary>Lets the window's thread take the click and run the job it starts.</summary>
+    Private Shared Sub Settle()
+        For i = 1 To 10
+            Application.DoEvents()
+            Threading.Thread.Sleep(30)
+        Next
     End Sub
 
     Private ReadOnly _answers As New Queue(Of KeyValuePair(Of String, Action(Of Form)))

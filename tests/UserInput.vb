@@ -60,7 +60,7 @@ Public NotInheritable Class UserInput
     End Sub
 
     ''' <summary>The screen point of control (its middle, or where in its client area) after asserting that a user can click there.</summary>
-    Private Shared Function PointOf(control As Control, where As Point?) As Point
+    Friend Shared Function PointOf(control As Control, where As Point?) As Point
         Return CType(control.Invoke(New Func(Of Object)(Function()
                                                            If Not control.Visible Then Throw New InvalidOperationException($"'{control.Name}' ({control.Text}) is not visible")
                                                            If Not control.Enabled Then Throw New InvalidOperationException($"'{control.Name}' ({control.Text}) is disabled")
