@@ -64,7 +64,7 @@ Public Class DependencyCache
         Case NodeType.NativeFormFolder : bRet = WFForm.FormFolder.InUse(provider, id)
         Case NodeType.NativeFormData : bRet = WFForm.FormData.InUse(provider, id)
         Case NodeType.UserDefinedMenu : bRet = Menu.UserDefinedMenu.InUse(provider, id)
-        Case NodeType.TasksList : bRet = Notification.TaskList.InUse(provider, id)
+        Case NodeType.TaskList : bRet = Notification.TaskList.InUse(provider, id)
         Case NodeType.IconFolder : bRet = Icon.IconFolder.InUse(provider, id)
         Case NodeType.Icon : bRet = Icon.Icon.InUse(provider, id)
         Case NodeType.Country : bRet = AddressBook.Country.InUse(provider, id)

@@ -140,6 +140,8 @@ Partial Public Class JobHandler
                 If addressBookLevel IsNot Nothing Then Return ListAnswer(addressBookLevel)
                 Dim journalLevel As IEnumerable(Of XElement) = JournalTreeLevel(p)
                 If journalLevel IsNot Nothing Then Return ListAnswer(journalLevel)
+                Dim taskListLevel As IEnumerable(Of XElement) = TaskListTreeLevel(p)
+                If taskListLevel IsNot Nothing Then Return ListAnswer(taskListLevel)
                 ' A level of the templates (nodeType Template) holds the template documents too.
                 ' The favourites node holds the caller's favourite folders (JobHandler.Shortcuts.vb).
                 Return ListAnswer(WithFavouriteFolders(TreeLevel(CInt(P_(p, "parentId")), CInt(P_(p, "parentType")), P_(p, "showDocuments") = "1" OrElse P_(p, "nodeType") = NODETYPE_TEMPLATE), p, caller))
@@ -211,6 +213,9 @@ Partial Public Class JobHandler
             Case "Save", "FileFolder_Save", "CreateDocumentFromUploadFileServer", "ServerCacheDocumentSave", "ShowActive", "DocumentVersion_LoadActive", "DocumentVersion_LoadAll",
                  "DoCheckOut", "ServerDoCheckIn", "UndoCheckOut", "FileFolder_InUse", "LoadByIdNumberSeries", "DeleteDocument", "WebServiceRestoreDocument", "FileFolder_LoadById"
                 Return RunDocumentJob(name, p, caller)
+            ' ---- the task lists: names, in use (JobHandler.TaskLists.vb) ----
+            Case "TaskList_CheckName", "TaskList_InUse"
+                Return RunTaskListJob(name, p)
             ' ---- the address book: contact types, contacts, groups, letter mailing lists (JobHandler.AddressBook.vb) ----
             Case "ExplorerView_LoadByType", "ExplorerViewUserRelation_GetRelationForUserAndNode", "ExplorerViewUserRelation_Save", "LoadAllContactType", "LoadAllInUseContactType", "Contact_LoadByContactTypeId", "Contact_LoadById", "Contact_LoadPersonsByCompanyId",
                  "Contact_LoadPrimaryPersonByCompanyId", "Contact_InUse", "Contact_Save", "Contact_Delete", "Contact_MultipleDelete", "DisableContact", "EnableContact",

@@ -1,6 +1,7 @@
-' The task jobs of the main window (a new task on a node, a task's form) and the form of a task,
-' written from their callers in this part (GartaNiaExplorer.45/.46.vb, the task buttons and grids);
-' tasks are made, loaded and saved through the model of 009.
+' The task jobs of the main window (a new task on a node, a task's form, a task list made or renamed)
+' and the form of a task, written from their callers in this part (GartaNiaExplorer.44/.45/.46.vb, the
+' task buttons, grids and the task list tree); tasks and task lists are made, loaded and saved through
+' the model of 009.
 Namespace ActionModel
 
     Partial Public Class TaskListAction
@@ -27,6 +28,8 @@ Namespace ActionModel
                     task = newTask
                 Case Fundamentals.Enums.Job.EditTask, Fundamentals.Enums.Job.Task_Edit
                     task = Fundamentals.Model.Notification.Notification.LoadById(provider, Id)
+                Case Fundamentals.Enums.Job.CreateNewNoteObject, Fundamentals.Enums.Job.EditTaskList
+                    Return SaveTaskList(provider)
                 Case Else
                     Return DialogResult.Cancel
             End Select
@@ -40,6 +43,30 @@ Namespace ActionModel
                 End If
                 Return result
             End Using
+        End Function
+
+        ''' <summary>
+        ''' CreateNewNoteObject makes a task list under the tree's node Id/Type (its first root),
+        ''' EditTaskList renames the task list Id: the name asked with the client's name dialog (one
+        ''' another list has is refused with the client's message), the list saved, and the task lists
+        ''' of the tree loaded again with it selected. OK when saved; ActionId then holds its id.
+        ''' </summary>
+        Private Function SaveTaskList(provider As Fundamentals.Model.Provider) As DialogResult
+            Dim list As Fundamentals.Model.Notification.TaskList = If(Job = Fundamentals.Enums.Job.CreateNewNoteObject, Fundamentals.Model.Notification.TaskList.Create(provider), Fundamentals.Model.Notification.TaskList.LoadById(provider, Id))
+            If list Is Nothing Then Return DialogResult.Cancel
+            Dim name As String = UserInterface.Contact.NameDialog.AskFreeName(TryCast(Owner, Form), Client.Label.GetLabel("@TaskListNode_Tasklists"), list.Name, Function(n) Fundamentals.Model.Notification.TaskList.CheckName(provider, list.TaskListId, n))
+            If name Is Nothing Then Return DialogResult.Cancel
+            list.Name = name
+            ActionId = list.Save()
+            Dim taskListTree As UI.GartaniaTreeView.TaskListTree = TryCast(Tree, UI.GartaniaTreeView.TaskListTree)
+            Dim node As DevComponents.AdvTree.Node = taskListTree?.FindNode(taskListTree.Nodes, Function(m) m.Id = Id AndAlso m.NodeType = Type, 1)
+            Dim parent As DevComponents.AdvTree.Node = If(Job = Fundamentals.Enums.Job.CreateNewNoteObject, node, node?.Parent)
+            If parent IsNot Nothing Then
+                taskListTree.LoadChildNodes(parent)
+                parent.Expand()
+                taskListTree.SelectedNode = taskListTree.FindNode(parent.Nodes, Function(m) m.NodeType = Fundamentals.Enums.NodeType.TaskList AndAlso m.Id = ActionId, 0)
+            End If
+            Return DialogResult.OK
         End Function
     End Class
 

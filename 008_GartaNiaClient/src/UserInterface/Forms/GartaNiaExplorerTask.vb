@@ -214,11 +214,11 @@ Partial Public Class GartaNiaExplorer
             Dim nb As NodeBase = CType(TaskListTree.SelectedNode.Tag, Fundamentals.Model.Nodes.NodeBase)
             TaskMoveButtonItem.Enabled = False
             Select Case nb.NodeType
-                Case NodeType.TaskNotification
+                Case NodeType.TaskList
                     TaskAddGeneralButtonItem.Enabled = True
                     ' A task list can be deleted only while the dependency cache reports it
                     ' unused.
-                    TaskDeleteButtonItem.Enabled = Not DependencyCache.InUse(My.MyApplication.Provider, NodeType.TaskNotification, Common.MyApplication.DependenceList, nb.Id, "")
+                    TaskDeleteButtonItem.Enabled = Not DependencyCache.InUse(My.MyApplication.Provider, NodeType.TaskList, Common.MyApplication.DependenceList, nb.Id, "")
                     SetPropertiesButtonEnabled(TaskEditButtonItem, True)
                 Case NodeType.AgendaNotification
                     TaskAddGeneralButtonItem.Enabled = True
@@ -306,9 +306,9 @@ Partial Public Class GartaNiaExplorer
             Dim nb As NodeBase = CType(TaskListTree.SelectedNode.Tag, Fundamentals.Model.Nodes.NodeBase)
             TaskMoveButtonItem.Enabled = False
             Select Case nb.NodeType
-                Case NodeType.TaskNotification
+                Case NodeType.TaskList
                     TaskAddGeneralButtonItem.Enabled = True
-                    TaskDeleteButtonItem.Enabled = Not DependencyCache.InUse(My.MyApplication.Provider, NodeType.TaskNotification, Common.MyApplication.DependenceList, nb.Id, "")
+                    TaskDeleteButtonItem.Enabled = Not DependencyCache.InUse(My.MyApplication.Provider, NodeType.TaskList, Common.MyApplication.DependenceList, nb.Id, "")
                     SetPropertiesButtonEnabled(TaskEditButtonItem, True)
 
                 Case Else
