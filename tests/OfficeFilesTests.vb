@@ -98,6 +98,23 @@ Public Class OfficeFilesTests
         Environment.SetEnvironmentVariable("TZDIR", Nothing)
     End Sub
 
+    ''' <summary>019 behind the Aspose check: a Word file of three pages becomes a TIFF of three A4 frames at 300 dpi, a page each.</summary>
+    <Fact>
+    Public Sub TiffOfAWordFileOfThreePagesHasAFrameAPage()
+        Dim docx = TempFile(".docx"), tiff = TempFile(".tiff")
+        WriteDocx(docx, New Body(Enumerable.Range(1, 130).Select(Function(i) New Paragraph(New Run(New Text("Line " & i)))).ToArray()))
+        Dim converter As New TiffCreationFunctions.ToTiffConverter(Nothing)
+        BehindTheAsposeCheck(Sub()
+                                 converter.CheckLicense()
+                                 Assert.True(converter.ConvertToTiff(docx, tiff))
+                             End Sub)
+        Using result = System.Drawing.Image.FromFile(tiff)
+            Assert.Equal(3, result.GetFrameCount(System.Drawing.Imaging.FrameDimension.Page))
+            result.SelectActiveFrame(System.Drawing.Imaging.FrameDimension.Page, 2)
+            Assert.Equal(New System.Drawing.Size(2479, 3508), result.Size)
+        End Using
+    End Sub
+
     ''' <summary>039's reports refuse where the Aspose licence refuses: nothing is written.</summary>
     <Fact>
     Public Sub PictureFolderReportStopsAtTheAsposeLicence()

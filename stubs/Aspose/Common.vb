@@ -1,7 +1,8 @@
 ' Stand-in for the parts every paid Aspose.* library shares: the licence check (which refuses every
 ' licence file, as a licence class does when its file is absent or not valid) and a plain page
 ' renderer. The renderer lays text lines out on A4 pages and hands the real drawing on to PDFsharp
-' (PDF files) and System.Drawing (JPEG/PNG/TIFF pages). It is no layout-exact renderer.
+' (PDF files), System.Drawing (JPEG/PNG/TIFF pages) and BitMiracle.LibTiff.NET (a TIFF of several
+' pages). It is no layout-exact renderer.
 
 Namespace Aspose
 
@@ -225,22 +226,50 @@ Namespace Aspose
                 End If
                 Return
             End If
-            Dim tiff = SdI.ImageCodecInfo.GetImageEncoders().First(Function(c) c.FormatID = SdI.ImageFormat.Tiff.Guid)
-            Using first As New SdI.EncoderParameters(2)
-                first.Param(0) = New SdI.EncoderParameter(SdI.Encoder.SaveFlag, CLng(SdI.EncoderValue.MultiFrame))
-                first.Param(1) = New SdI.EncoderParameter(SdI.Encoder.Compression, CLng(If(lzw, SdI.EncoderValue.CompressionLZW, SdI.EncoderValue.CompressionNone)))
-                bitmaps(0).Save(output, tiff, first)
+            ' Several pages: one frame each (libgdiplus has no Image.SaveAdd), written by LibTiff.NET.
+            Dim buffer As New MemoryStream()
+            Using tif = Lt.Tiff.ClientOpen("pages", "w", buffer, New Lt.TiffStream())
+                For i = 0 To bitmaps.Count - 1
+                    WriteTiffFrame(tif, bitmaps(i), lzw, i, bitmaps.Count)
+                Next
             End Using
-            For i = 1 To bitmaps.Count - 1
-                Using more As New SdI.EncoderParameters(1)
-                    more.Param(0) = New SdI.EncoderParameter(SdI.Encoder.SaveFlag, CLng(SdI.EncoderValue.FrameDimensionPage))
-                    bitmaps(0).SaveAdd(bitmaps(i), more)
-                End Using
-            Next
-            Using last As New SdI.EncoderParameters(1)
-                last.Param(0) = New SdI.EncoderParameter(SdI.Encoder.SaveFlag, CLng(SdI.EncoderValue.Flush))
-                bitmaps(0).SaveAdd(last)
-            End Using
+            Dim bytes = buffer.ToArray()
+            output.Write(bytes, 0, bytes.Length)
+        End Sub
+
+        ''' <summary>Writes bitmap as page index of count (RGB, 8 bits a sample, at its resolution) into tif.</summary>
+        Private Sub WriteTiffFrame(tif As Lt.Tiff, bitmap As Sd.Bitmap, lzw As Boolean, index As Integer, count As Integer)
+            Dim width = bitmap.Width, height = bitmap.Height
+            tif.SetField(Lt.TiffTag.IMAGEWIDTH, width)
+            tif.SetField(Lt.TiffTag.IMAGELENGTH, height)
+            tif.SetField(Lt.TiffTag.SAMPLESPERPIXEL, 3)
+            tif.SetField(Lt.TiffTag.BITSPERSAMPLE, 8)
+            tif.SetField(Lt.TiffTag.PHOTOMETRIC, Lt.Photometric.RGB)
+            tif.SetField(Lt.TiffTag.PLANARCONFIG, Lt.PlanarConfig.CONTIG)
+            tif.SetField(Lt.TiffTag.COMPRESSION, If(lzw, Lt.Compression.LZW, Lt.Compression.NONE))
+            tif.SetField(Lt.TiffTag.ROWSPERSTRIP, tif.DefaultStripSize(0))
+            tif.SetField(Lt.TiffTag.XRESOLUTION, CDbl(bitmap.HorizontalResolution))
+            tif.SetField(Lt.TiffTag.YRESOLUTION, CDbl(bitmap.VerticalResolution))
+            tif.SetField(Lt.TiffTag.RESOLUTIONUNIT, Lt.ResUnit.INCH)
+            tif.SetField(Lt.TiffTag.SUBFILETYPE, Lt.FileType.PAGE)
+            tif.SetField(Lt.TiffTag.PAGENUMBER, index, count)
+            Dim data = bitmap.LockBits(New Sd.Rectangle(0, 0, width, height), SdI.ImageLockMode.ReadOnly, SdI.PixelFormat.Format24bppRgb)
+            Try
+                Dim row(data.Stride - 1) As Byte
+                For y = 0 To height - 1
+                    Runtime.InteropServices.Marshal.Copy(data.Scan0 + y * data.Stride, row, 0, data.Stride)
+                    ' GDI+ keeps blue, green, red; the TIFF wants red, green, blue.
+                    For x = 0 To width - 1
+                        Dim blue = row(3 * x)
+                        row(3 * x) = row(3 * x + 2)
+                        row(3 * x + 2) = blue
+                    Next
+                    tif.WriteScanline(row, y)
+                Next
+            Finally
+                bitmap.UnlockBits(data)
+            End Try
+            tif.WriteDirectory()
         End Sub
 
         ''' <summary>Renders pages (all, or those listed) and saves them as images.</summary>
