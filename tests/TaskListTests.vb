@@ -34,7 +34,7 @@ Public Module TaskListsTry
             If name = "Case work" Then
                 Dim box = WaitForForm("MessageBoxForm")
                 Console.WriteLine("name in use: " & OnUi(box, Function() box.Text & ": " & CStr(Member(box, "msgbox_text"))))
-                UserInput.Keys("Return")
+                UserInput.Press(OnUi(box, Function() box.Controls.OfType(Of System.Windows.Forms.Button)().Single()))
             End If
         Next
         Console.WriteLine("task lists: " & TaskListTreeTry.Names(explorer, tree))
