@@ -370,14 +370,6 @@ Partial Public Class StudioTests
         Settle()
     End Sub
 
-    ''' <summary>Lets the window's thread take the click and run the job it starts.</summary>
-    Private Shared Sub Settle()
-        For i = 1 To 10
-            Application.DoEvents()
-            Threading.Thread.Sleep(30)
-        Next
-    End Sub
-
     Private ReadOnly _answers As New Queue(Of KeyValuePair(Of String, Action(Of Form)))
 
     ''' <summary>Once a window of that class is shown (after the ones asked for before), the user does work in it.</summary>
