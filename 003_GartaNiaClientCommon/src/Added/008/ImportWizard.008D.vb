@@ -36,8 +36,8 @@ Namespace Global.GartaNia.Client.UserInterface.Import
         End Property
 
         ''' <summary>
-        ''' A wizard for the files named in commandLineItems (command-line keys such as /sendto are
-        ''' skipped; a folder gives the files in it). False when no file is left.
+        ''' A wizard for the files named in commandLineItems (what is no file or folder, such as the
+        ''' key /sendto, is skipped; a folder gives the files in it). False when no file is left.
         ''' </summary>
         Public Shared Function TryCreate(ByRef wizard As ImportWizard, commandLineItems As System.Collections.ObjectModel.ReadOnlyCollection(Of String), importFromScanNote As Boolean,
                                          owner As Object, destination As Global.GartaNia.Fundamentals.Model.Nodes.NodeBase) As Boolean
@@ -45,7 +45,7 @@ Namespace Global.GartaNia.Client.UserInterface.Import
             If commandLineItems Is Nothing Then Return False
             Dim files As New List(Of String)
             For Each item As String In commandLineItems
-                If String.IsNullOrWhiteSpace(item) OrElse item.StartsWith("/") Then Continue For
+                If String.IsNullOrWhiteSpace(item) Then Continue For
                 If IO.Directory.Exists(item) Then
                     files.AddRange(IO.Directory.GetFiles(item, "*", IO.SearchOption.AllDirectories))
                 ElseIf IO.File.Exists(item) Then
