@@ -292,6 +292,10 @@ Partial Public Class JobHandler
                  "JobSignerRoleTypeLoadAll"
                 Return RunAddinJob(name, p, caller)
 
+            ' ---- the unused database indexes the client reports to the licence service (JobHandler.LicenseService.vb) ----
+            Case "Indexing_UnusedIndexes_RunAnalyzer"
+                Return RunUnusedIndexesJob(name)
+
             ' ---- the server's general data: its version, and the session's admin mode ----
             Case "Invariant_Check_ServerVersion"
                 Return _Data.General("version")

@@ -107,6 +107,18 @@ Module Program
         End If
         Dim body As JObject = If(String.IsNullOrWhiteSpace(bodyText), New JObject(), JObject.Parse(bodyText))
 
+        If context.Request.Url.AbsolutePath.Contains("/LicenseService/") Then
+            ' The maker's licence service (JobHandler.LicenseService.vb).
+            Dim licenceAnswer As JToken = handler.RunLicenseService(method)
+            Console.WriteLine("LicenseService {0} -> {1}", method, If(licenceAnswer Is Nothing, "not served", licenceAnswer.ToString(Newtonsoft.Json.Formatting.None)))
+            If licenceAnswer Is Nothing Then
+                WriteJson(context.Response, 404, New JObject(New JProperty("Message", "No licence service method " & method)))
+            Else
+                WriteJson(context.Response, 200, New JObject(New JProperty("d", licenceAnswer)))
+            End If
+            Return
+        End If
+
         Select Case method
             Case "IsAvailable"
                 Console.WriteLine("IsAvailable -> {0}", handler.Availability)

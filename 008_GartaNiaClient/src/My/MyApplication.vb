@@ -86,6 +86,11 @@ Namespace My
 
             Model.Settings.SharedProvider = Provider
 
+            ' The licence service: at the administrator's address of the server connections
+            ' setting, where 009 reads it.
+            Common.MyApplication.LicenseServiceUrl = CType(Model.Settings.AllSettings(Setting.SettingEnum.ServerConnections).Value, Setting.StringValue)(Setting.TypeSetting.AdminSetting)
+            Common.MyApplication.LicenseServiceClient = New Fundamentals.WebServiceClient.LicenseServiceClient(Common.MyApplication.LicenseServiceUrl)
+
             If ResetAdminMode Then
                 Fundamentals.Model.General.ResetAdminMode(Provider)
             End If

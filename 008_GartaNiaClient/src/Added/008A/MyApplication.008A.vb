@@ -75,7 +75,7 @@ Namespace My
             LastUsedLoginInfo.LastUsedLogin = Provider.CurrentUser.Account
         End Sub
 
-        ''' <summary>With /debugmode on the command line, the start trace is written at once (not buffered).</summary>
+        ''' <summary>With /debug on the command line, the start trace is written at once (not buffered).</summary>
         Private Sub DebugCheckNeedExecDebugMethods()
             If ExistsInCommandLineKey(CommandLineKeys.DebugMode, Nothing) Then Trace.AutoFlush = True
         End Sub
