@@ -292,6 +292,10 @@ Partial Public Class JobHandler
                  "JobSignerRoleTypeLoadAll"
                 Return RunAddinJob(name, p, caller)
 
+            ' ---- the client's command-line starts: a document by its number (JobHandler.CommandLine.vb) ----
+            Case "LoadDocumentsByNumber"
+                Return RunCommandLineJob(name, p, caller)
+
             ' ---- the unused database indexes the client reports to the licence service (JobHandler.LicenseService.vb) ----
             Case "Indexing_UnusedIndexes_RunAnalyzer"
                 Return RunUnusedIndexesJob(name)

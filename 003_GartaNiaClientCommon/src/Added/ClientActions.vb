@@ -6,8 +6,9 @@
 Namespace Global.GartaNia.Client.ActionModel
     ''' <summary>
     ''' The file jobs: NewFile asks for the file type (NewFileDialog), opens the new file's form
-    ''' under the node Id/Type and leaves the saved file's id in ActionId; FileAction opens the form
-    ''' of the file Id (its properties: its title, number and description).
+    ''' under the node Id/Type and leaves the saved file's id in ActionId; FileAction (and
+    ''' DialogProperties) opens the form of the file Id (its properties: its title, number and
+    ''' description); Open opens the file Id/Type in the main window's tree, its items listed.
     ''' </summary>
     Partial Public Class FileAction
         Inherits ActionBase
@@ -19,7 +20,8 @@ Namespace Global.GartaNia.Client.ActionModel
 
         Protected Overrides Function ExecuteJob() As System.Windows.Forms.DialogResult
             If IsOfflineJob Then Return ExecuteOfflineJob()
-            If Job = Global.GartaNia.Fundamentals.Enums.Job.FileAction Then Return EditProperties()
+            If Job = Global.GartaNia.Fundamentals.Enums.Job.FileAction OrElse Job = Global.GartaNia.Fundamentals.Enums.Job.DialogProperties Then Return EditProperties()
+            If Job = Global.GartaNia.Fundamentals.Enums.Job.Open Then Return If(CBool(Global.GartaNia.Client.Common.MyApplication.ExplorerManager.LocateItem(Type, Id)), System.Windows.Forms.DialogResult.OK, System.Windows.Forms.DialogResult.Cancel)
             If Job <> Global.GartaNia.Fundamentals.Enums.Job.NewFile AndAlso Job <> Global.GartaNia.Fundamentals.Enums.Job.FileCreate Then Return System.Windows.Forms.DialogResult.Cancel
             Dim provider As Global.GartaNia.Fundamentals.Model.Provider = Global.GartaNia.Client.Common.MyApplication.Provider
             Using dialog As New Global.GartaNia.Client.UI.Forms.File.NewFileDialog(Id, Type)
