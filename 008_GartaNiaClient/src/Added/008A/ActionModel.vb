@@ -96,13 +96,11 @@ Namespace ActionModel
         End Function
 
         ''' <summary>
-        ''' Shows the document (its form, read only) after waiting officeDocumentSleep milliseconds.
+        ''' Opens the active version of the document in its viewer, as the show-active-version job
+        ''' does (OU_Document_ShowActiveVersion).
         ''' </summary>
         Public Shared Function ExecuteDocumentViewProcess(documentId As Integer, officeDocumentSleep As Integer, isModal As Boolean) As DialogResult
-            Dim document As Fundamentals.Model.Document = Fundamentals.Model.Document.LoadById(Common.MyApplication.Provider, documentId)
-            If CanViewDocument(document) <> ReasonForbiddenShow.None Then Return DialogResult.Cancel
-            Return CommonDocumentAction.Document_Edit(document, Form.ActiveForm, officeDocumentSleep, isModal, False, Nothing, False, False,
-                                                      openFormMode:=UserInterface.Designer.NewModelFormDesignBase.OpenFormMode.None)
+            Return New Action(New DocumentAction() With {.Job = Fundamentals.Enums.Job.OU_Document_ShowActiveVersion, .Id = documentId, .Type = Fundamentals.Enums.NodeType.Document}).Execute()
         End Function
 
         ''' <summary>Shows the given version of the document (its form, read only).</summary>
