@@ -1,6 +1,7 @@
 ' Stands in for the jobs of the GartaNia application server that the client's command-line starts
-' send (a document number to locate, show or open): the document record of that number, compared
-' without regard to case as the database does (the client lowers the command line's value).
+' send: the document record of a number (to locate, show or open), compared without regard to case
+' as the database does (the client lowers the command line's value); the files whose regarding
+' identity (a CPR or CVR number, identityValue) is the one searched for.
 Partial Public Class JobHandler
 
     ''' <summary>
@@ -10,6 +11,8 @@ Partial Public Class JobHandler
         Select Case name
             Case "LoadDocumentsByNumber"
                 Return ObjectAnswer(_Data.Records("Document").FirstOrDefault(Function(d) String.Equals(CStr(d.Attribute("number")), P_(p, "number").Trim(), StringComparison.OrdinalIgnoreCase)))
+            Case "LoadFilesByRegardingIdentity"
+                Return ListAnswer(_Data.Records("File").Where(Function(f) CStr(f.Attribute("identityValue")) = P_(p, "identity")))
         End Select
         Return Nothing
     End Function
