@@ -129,11 +129,7 @@ Public Class DataStore
                                                                      (String.Equals(CStr(a.Element("User").Attribute("account")), accountOrId, StringComparison.OrdinalIgnoreCase) OrElse
                                                                       CStr(a.Element("User").Attribute("userId")) = accountOrId))
         If accountElement Is Nothing Then Return False
-        Dim saltBytes(15) As Byte
-        Using random As New Security.Cryptography.RNGCryptoServiceProvider()
-            random.GetBytes(saltBytes)
-        End Using
-        Dim salt As String = Convert.ToBase64String(saltBytes)
+        Dim salt As String = NewSalt()
         ' The password it replaces joins the account's history (the password-history check reads it).
         If accountElement.Attribute("hash") IsNot Nothing Then
             accountElement.Add(New XElement("Previous", New XAttribute("salt", CStr(accountElement.Attribute("salt"))), New XAttribute("hash", CStr(accountElement.Attribute("hash")))))
@@ -160,9 +156,18 @@ Public Class DataStore
             Function(entry) Not String.IsNullOrEmpty(CStr(entry.Attribute("salt"))) AndAlso HashPassword(If(password, ""), CStr(entry.Attribute("salt"))) = CStr(entry.Attribute("hash")))
     End Function
 
-    Private Shared Function HashPassword(ByVal password As String, ByVal salt As String) As String
+    Friend Shared Function HashPassword(ByVal password As String, ByVal salt As String) As String
         Dim key As Byte() = SCrypt.Generate(Encoding.UTF8.GetBytes(password & salt), Encoding.UTF8.GetBytes(salt), SCRYPT_N, SCRYPT_R, SCRYPT_P, HASH_LENGTH)
         Return Convert.ToBase64String(key)
+    End Function
+
+    ''' <summary>16 random bytes in Base64, the salt of a password.</summary>
+    Friend Shared Function NewSalt() As String
+        Dim saltBytes(15) As Byte
+        Using random As New Security.Cryptography.RNGCryptoServiceProvider()
+            random.GetBytes(saltBytes)
+        End Using
+        Return Convert.ToBase64String(saltBytes)
     End Function
 
 #End Region

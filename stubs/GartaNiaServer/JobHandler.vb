@@ -292,8 +292,8 @@ Partial Public Class JobHandler
                  "JobSignerRoleTypeLoadAll"
                 Return RunAddinJob(name, p, caller)
 
-            ' ---- the client's command-line starts: a document by its number, files by their identity (JobHandler.CommandLine.vb) ----
-            Case "LoadDocumentsByNumber", "LoadFilesByRegardingIdentity"
+            ' ---- the client's command-line starts: a document by its number, files by their identity, the administrator's logon (JobHandler.CommandLine.vb) ----
+            Case "LoadDocumentsByNumber", "LoadFilesByRegardingIdentity", "User_Authenticate"
                 Return RunCommandLineJob(name, p, caller)
 
             ' ---- the unused database indexes the client reports to the licence service (JobHandler.LicenseService.vb) ----

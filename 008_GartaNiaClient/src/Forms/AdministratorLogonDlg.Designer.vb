@@ -43,7 +43,7 @@ Partial Class AdministratorLogonDlg
         '
         Me.TableLayoutPanel1.AutoSize = True
         Me.TableLayoutPanel1.ColumnCount = 3
-        Me.TableLayoutPanel2.SetColumnSpan(Me.TableLayoutPanel1, 2)
+        Me.TableLayoutPanel2.SetColumnSpan(Me.TableLayoutPanel1, 1)
         Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle())
         Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle())
         Me.TableLayoutPanel1.ColumnStyles.Add(New System.Windows.Forms.ColumnStyle())
