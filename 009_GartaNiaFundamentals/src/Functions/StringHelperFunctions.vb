@@ -74,8 +74,9 @@ Namespace Global.GartaNia.StringHelperFunctions
             Return Global.GartaNia.TextHelper.IsGuid(value)
         End Function
 
+        ''' <summary>The bytes as ASCII text (a debug message's body, as the debug form of 028 reads it).</summary>
         Public Function ByteArrayToString(ByVal bytes As Byte()) As String
-            Return GartaNia.Fundamentals.Model.Providers.WebService.CompressWrapper.ByteArrayToString(bytes)
+            Return System.Text.Encoding.ASCII.GetString(bytes)
         End Function
 
         ''' <summary>The MD5 hash of the text's UTF-16 bytes, each byte written as its decimal number.</summary>
