@@ -49,7 +49,7 @@ Public Module ExplorerTry
         PutLicenceBehindTheChecks()
         Dim work As New Threading.Thread(Sub() Drive(args(0))) With {.IsBackground = True}
         work.Start()
-        ClientAssembly.EntryPoint.Invoke(Nothing, New Object() {New String() {}})
+        ClientAssembly.EntryPoint.Invoke(Nothing, New Object() {args.Skip(2).ToArray()})
         Return 0
     End Function
 
@@ -76,8 +76,8 @@ Public Module ExplorerTry
         Throw New MissingMemberException(target.GetType().Name, name)
     End Function
 
-    Public Function RunInOwnProcess(port As Integer, job As String) As String
-        Dim info As New ProcessStartInfo("mono", $"""{GetType(ExplorerTry).Assembly.Location}"" {job} {port}") With {
+    Public Function RunInOwnProcess(port As Integer, job As String, ParamArray clientArguments As String()) As String
+        Dim info As New ProcessStartInfo("mono", $"""{GetType(ExplorerTry).Assembly.Location}"" {job} {port}" & String.Concat(clientArguments.Select(Function(a) $" ""{a}"""))) With {
             .UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = Path.GetDirectoryName(GetType(ExplorerTry).Assembly.Location)}
         info.EnvironmentVariables("MONO_IOMAP") = "all"
         Using child = Process.Start(info)
