@@ -297,6 +297,14 @@ Partial Public Class JobHandler
                  "JobSignerRoleTypeLoadAll"
                 Return RunAddinJob(name, p, caller)
 
+            ' ---- the client's command-line starts: a document by its number, files by their identity, the administrator's logon (JobHandler.CommandLine.vb) ----
+            Case "LoadDocumentsByNumber", "LoadFilesByRegardingIdentity", "User_Authenticate"
+                Return RunCommandLineJob(name, p, caller)
+
+            ' ---- the unused database indexes the client reports to the licence service (JobHandler.LicenseService.vb) ----
+            Case "Indexing_UnusedIndexes_RunAnalyzer"
+                Return RunUnusedIndexesJob(name)
+
             ' ---- the server's general data: its version, and the session's admin mode ----
             Case "Invariant_Check_ServerVersion"
                 Return _Data.General("version")
