@@ -511,8 +511,8 @@ Public Class ManagementStudio
         StyleManager.ChangeStyle(eStyle.Office2010Black)
 
         ' Set Theme Colors and the Style color selection
-        If Not My.MyApplication.ApplicationUserPreferences.IsColorEmpty Then
-            StyleManager.ColorTint = My.MyApplication.ApplicationUserPreferences.StyleColor
+        If Not Global.GartaNia.Client.Common.MyApplication.ApplicationUserPreferences.IsColorEmpty Then
+            StyleManager.ColorTint = Global.GartaNia.Client.Common.MyApplication.ApplicationUserPreferences.StyleColor
         End If
         ApplyGridBackgroundColor(Nothing, Nothing)
 

@@ -72,6 +72,10 @@ Partial Public Class JobHandler
                          New XAttribute("majorVersion", CStr(node.Attribute("majorVersion"))), New XAttribute("minorVersion", CStr(node.Attribute("minorVersion"))),
                          New XAttribute("number", Value(record, "number", "")), New XAttribute("checkedOutToId", CStr(node.Attribute("checkedoutto"))),
                          New XAttribute("fileSize", CStr(node.Attribute("fileSize"))))
+                ' Who has it checked out, as the item's checkedOutTo element names the user.
+                Dim holder As XElement = _Data.FindUser("userId", If(CStr(node.Attribute("checkedoutto")), "0"))
+                If holder IsNot Nothing Then item.Add(New XElement("checkedOutTo", New XAttribute("userId", CStr(holder.Attribute("userId"))), New XAttribute("displayName", CStr(holder.Attribute("userName"))),
+                                                                    New XAttribute("account", CStr(holder.Attribute("account"))), New XAttribute("domain", CStr(holder.Attribute("domain")))))
             Case "FavouriteFolder"
                 item.Add(New XAttribute("tableId", Value(record, "tableId", "0")))
                 item.SetAttributeValue("createdById", Value(record, "userId", "0"))

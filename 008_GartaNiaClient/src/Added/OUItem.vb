@@ -49,7 +49,12 @@ Namespace UserInterface.OU
         Public Property LastEdited_LocalTime As Date
         Public Property CheckedOutTo As Global.GartaNia.Fundamentals.Model.Users.UserInformation
         Public Property CheckedOutToId As Integer
-        Public Property CheckedOutToUserId As Integer
+        ''' <summary>The user who has the document checked out: CheckedOutToId under the name the ribbon's checks read.</summary>
+        Public ReadOnly Property CheckedOutToUserId As Integer
+            Get
+                Return CheckedOutToId
+            End Get
+        End Property
         Public Property CheckOutDate As Date = Date.MinValue
         Public Property CheckOutDate_LocalTime As Date
         Public Property DateTaken As Date?

@@ -84,11 +84,19 @@ Namespace Global.GartaNia.Client.Common
         ' ---- members the parts above 040 (003, 008, 014, 015) call; proposed by the 003 helper ----
         Private Shared _ApplicationUserPreferences As Global.GartaNia.Fundamentals.Model.Preferences.ApplicationUserPreferences
 
-        ''' <summary>The preferences of the signed-in user (style, preview, ...), loaded on first use unless the program set them.</summary>
+        ''' <summary>
+        ''' The preferences of the signed-in user (style, preview, ...), loaded on first use unless the program set them;
+        ''' a user who has none stored gets them made for the primary monitor's size, and saved.
+        ''' </summary>
         Public Shared Property ApplicationUserPreferences As Global.GartaNia.Fundamentals.Model.Preferences.ApplicationUserPreferences
             Get
                 If _ApplicationUserPreferences Is Nothing AndAlso Provider IsNot Nothing Then
                     _ApplicationUserPreferences = Global.GartaNia.Fundamentals.Model.Preferences.ApplicationUserPreferences.LoadByUserIdNew(Provider, Provider.UserId)
+                    If _ApplicationUserPreferences Is Nothing Then
+                        _ApplicationUserPreferences = Global.GartaNia.Fundamentals.Model.Preferences.ApplicationUserPreferences.Create(Provider,
+                            System.Windows.Forms.SystemInformation.PrimaryMonitorSize.Width, System.Windows.Forms.SystemInformation.PrimaryMonitorSize.Height)
+                        _ApplicationUserPreferences.Save()
+                    End If
                 End If
                 Return _ApplicationUserPreferences
             End Get

@@ -94,7 +94,7 @@ Public Class File
         ' Title is taken from Name, not from Title. A node created from a record copies the record
         ' Title into both, so a round trip keeps it only while Name is unchanged.
         Dim file = New GartaNia.Fundamentals.Model.File(Provider) With {
-            .Id = Me.FileId,
+            .Id = Me.Id,
             .RefNodeId = Me.Parent,
             .NodeType = Me.ParentNodeType,
             .Title = Me.Name,
