@@ -5,10 +5,10 @@ Namespace UserInterface.Forms
     ''' The ribbon tab that is selected in the main window or the meta-form designer.
     ''' </summary>
     Public Enum RibbonTabEnumItem
-        Unknown
-        NotDefined
-        OrganisationTab
+        Unknown = -1
+        OrganisationTab ' 0: the callers take a selected tab of 0 for the organisation tab (IsSelectedOrganisationOrMediaTab ...)
         StartUpTabItem = OrganisationTab ' another name of OrganisationTab (the tab of the organisation's tree and start page)
+        NotDefined
         OUTabItem
         AddressBookRibbonTabItem
         JournalRibbonTabItem
