@@ -104,9 +104,14 @@ Namespace UserInterface.OU
 #End Region
 
 #Region "Selection"
+        ''' <summary>
+        ''' The grid has the focus of its window: it is focused, or it is where the window's focus is kept while
+        ''' another window was active (a button of the window clicked then finds it there, as Windows gives it back).
+        ''' </summary>
         Public ReadOnly Property GridIsFocused As Boolean
             Get
-                Return OUTreeExplorerDataGridView.Focused
+                Dim window As System.Windows.Forms.Form = FindForm()
+                Return OUTreeExplorerDataGridView.Focused OrElse (ActiveControl Is OUTreeExplorerDataGridView AndAlso window IsNot Nothing AndAlso window.ActiveControl Is Me)
             End Get
         End Property
 
