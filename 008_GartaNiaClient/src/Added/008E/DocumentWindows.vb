@@ -5,7 +5,7 @@ Imports System.Windows.Forms
 Namespace Global.GartaNia.Client.Forms
     ''' <summary>
     ''' Checks a checked-out document in (Job.DocumentCheckIn: a new minor or major version with a
-    ''' comment) or undoes the check-out (any other job). After OK, Document is the document as
+    ''' comment, or undo the edit instead) or undoes the check-out (any other job). After OK, Document is the document as
     ''' checked in and FeedBackMessage holds what the server said about it.
     ''' </summary>
     Public Class CheckInUndoCheckOut
@@ -17,6 +17,8 @@ Namespace Global.GartaNia.Client.Forms
         Private ReadOnly _KeepCheckedOutBox As New CheckBox() With {.Dock = DockStyle.Bottom}
         Private ReadOnly _OkButton As New Button() With {.AutoSize = True}
         Private ReadOnly _CancelButton As New Button() With {.AutoSize = True, .DialogResult = DialogResult.Cancel}
+        ' The check-in's choice to undo the edit (DocumentCheckInOption.UndoEdit): the dialog ends with Abort and the caller undoes the check-out.
+        Private ReadOnly _UndoCheckOutButton As New Button() With {.AutoSize = True, .DialogResult = DialogResult.Abort}
 
         Public Sub New(document As Global.GartaNia.Fundamentals.Model.Document, job As Global.GartaNia.Fundamentals.Enums.Job, provider As Global.GartaNia.Fundamentals.Model.Provider,
                        isAgendaExplorerActive As Boolean, isSilent As Boolean)
@@ -37,6 +39,8 @@ Namespace Global.GartaNia.Client.Forms
             buttons.Controls.Add(_CancelButton)
             buttons.Controls.Add(_OkButton)
             If job = Global.GartaNia.Fundamentals.Enums.Job.DocumentCheckIn Then
+                _UndoCheckOutButton.Text = Global.GartaNia.Client.Label.GetLabel("@General_UndoCheckOut")
+                buttons.Controls.Add(_UndoCheckOutButton)
                 Controls.Add(_CommentBox)
                 Controls.Add(_MajorVersionBox)
                 Controls.Add(_KeepCheckedOutBox)

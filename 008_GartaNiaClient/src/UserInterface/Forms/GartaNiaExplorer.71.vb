@@ -329,6 +329,9 @@ Partial Public Class GartaNiaExplorer
                 MyBase.MsgBox(checkInForm.FeedBackMessage, MsgBoxStyle.OkOnly, Nothing, Nothing)
             End If
 
+            ' The user chose to undo the edit instead (the dialog's undo check-out).
+            If result = DialogResult.Abort AndAlso OUItem IsNot Nothing AndAlso OUItem.Id = document.Id Then Document_UndoCheckOut(OUItem, OUTree, CurrentOUTreeExplorer)
+
             If result = DialogResult.OK Then
                 ' The form's Document replaces the argument so the refresh uses the checked-in
                 ' state, not the state from before the dialog.
