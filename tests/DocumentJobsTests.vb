@@ -19,7 +19,7 @@ Public Class DocumentJobsTests
         Public Sub New()
             Dim port = ServerStandIn.FreePort()
             ' demo's local work folder (its home directory, where documents are fetched to), one of this run's own.
-            File.WriteAllText(Data, File.ReadAllText(Data).Replace("account=""demo"" domain="""" homeDirectory=""""", $"account=""demo"" domain="""" homeDirectory=""{Path.Combine(Path.GetTempPath(), "DocumentJobs" & port)}"""))
+            File.WriteAllText(Data, File.ReadAllText(Data).Replace("account=""demo"" domain="""" homeDirectory=""/tmp/gartania-demo""", $"account=""demo"" domain="""" homeDirectory=""{Path.Combine(Path.GetTempPath(), "DocumentJobs" & port)}"""))
             Dim server = ServerStandIn.Start(port, Data, ServerStandIn.LogTo("DocumentJobsTests.server.log"))
             Try
                 Output = ExplorerTry.RunInOwnProcess(port, "DocumentJobs")
@@ -58,7 +58,7 @@ Public Class DocumentJobsTests
 
     <Fact>
     Public Sub CreateFile_WithoutANameIsRefusedByTheFormAndNothingIsSaved()
-        Assert.Contains("empty file name: @Validation_RequiredFieldsAreNotFilledOut, form open: True", _Run.Output)
+        Assert.Contains("empty file name: @Validation_RequiredFieldsAreNotFilledOut, form open: True, icon inside: True", _Run.Output)
         Assert.Equal(3, _Run.Records("File").Count())
     End Sub
 
@@ -95,17 +95,27 @@ Public Class DocumentJobsTests
     Public Sub OpenCheckOutCheckIn_FetchTheContentAndSaveTheNewVersionThatIsFetchedBackEqual()
         Assert.Contains("opened: Merger plan.txt = Plan of the merger, first version", _Run.Output)
         Assert.Contains("checked out: Merger plan.txt = Plan of the merger, first version", _Run.Output)
+        Assert.Contains("check in shown: True, check out shown: False", _Run.Output)
         Assert.Contains("opened: Merger plan.txt = Plan of the merger, second version", _Run.Output)
         Assert.Matches("versions: 1\.1 \* [^|]+ demo Dates agreed \| 1\.0 ", _Run.Output)
         Dim document = _Run.Records("Document").Single(Function(d) CStr(d.Attribute("title")) = "Merger plan")
         Assert.Equal(2, _Run.Records("DocumentVersion").Count(Function(v) CStr(v.Attribute("documentId")) = CStr(document.Attribute("id"))))
-        ' The undone check-out (UndoCheckOut) leaves the document free and its versions as they were.
         Assert.Null(document.Attribute("checkOutToId"))
     End Sub
 
+    ''' <summary>The check-in window's undo check-out, confirmed, leaves the document free and its versions as they were.</summary>
     <Fact>
-    Public Sub CheckIn_OfADocumentTheOtherUserHasCheckedOutIsRefusedAndNothingIsSaved()
-        Assert.Contains("check-in refused: @Document_CheckedOutWantToSeeReadOnlyVersion", _Run.Output)
+    Public Sub UndoCheckOut_FromTheCheckInWindowFreesTheDocumentAndKeepsItsVersions()
+        Assert.Contains("undo check-out window: @General_UndoCheckOut - Merger plan", _Run.Output)
+        Assert.Matches("after undo: check out shown: True\s+opened: Merger plan\.txt = Plan of the merger, second version", _Run.Output)
+        Dim document = _Run.Records("Document").Single(Function(d) CStr(d.Attribute("title")) = "Merger plan")
+        Assert.Null(document.Attribute("checkOutToId"))
+        Assert.Equal(2, _Run.Records("DocumentVersion").Count(Function(v) CStr(v.Attribute("documentId")) = CStr(document.Attribute("id"))))
+    End Sub
+
+    <Fact>
+    Public Sub CheckIn_OfADocumentTheOtherUserHasCheckedOutIsNotOfferedAndNothingIsSaved()
+        Assert.Contains("check in shown for second's check-out: False, check out: False", _Run.Output)
         Assert.Equal("2", CStr(_Run.Records("Document").Single(Function(d) CStr(d.Attribute("id")) = "1003").Attribute("checkOutToId")))
         Assert.Equal(1, _Run.Records("DocumentVersion").Count(Function(v) CStr(v.Attribute("documentId")) = "1003"))
     End Sub
@@ -119,7 +129,10 @@ Public Class DocumentJobsTests
     End Sub
 End Class
 
-''' <summary>The jobs, one after another in the main window; a line for each finding.</summary>
+''' <summary>
+''' The jobs, one after another in the main window, each done with the mouse and keys as a user does
+''' (UserInput); a line for each finding.
+''' </summary>
 Public Module DocumentJobsTry
 
     Private ReadOnly Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
@@ -152,58 +165,62 @@ Public Module DocumentJobsTry
 
 #Region " Jobs "
 
-    ''' <summary>Opens a new file's form in the OU Legal from the ribbon; the form's design control.</summary>
+    ''' <summary>Opens a new file's form in the OU Legal from the ribbon (New items, File); the form's design control.</summary>
     Private Function OpenNewFileForm(explorer As Form) As Control
         SelectNode(explorer, "Example Ltd", "Legal")
-        Click(explorer, "FileCreateButtonItem")
+        Click(explorer, "NewItemsButton", "FileCreateButtonItem")
         Dim dialog = WaitFor("NewFileDialog")
-        OnUi(dialog, Sub() CType(dialog.AcceptButton, Button).PerformClick())
+        UserInput.Press(OnUi(dialog, Function() CType(dialog.AcceptButton, Button)))
         Dim host = WaitFor("DocumentBaseHost")
         Return OnUi(host, Function() host.Controls.OfType(Of Control)().First(Function(c) c.GetType().Name = "FileFormDesign"))
     End Function
 
+    ''' <summary>Saved without a name: the form's message on the name box, its error icon inside the window.</summary>
     Private Sub EmptyFileName(explorer As Form)
         Dim design = OpenNewFileForm(explorer)
         Dim host = OnUi(design, Function() design.FindForm())
-        OnUi(design, Sub() SaveButton(design).PerformClick())
+        UserInput.Press(SaveButton(design))
         Threading.Thread.Sleep(1000)
-        Console.WriteLine("empty file name: {0}, form open: {1}", OnUi(design, Function() CType(Member(design, "DocumentBaseErrorProvider"), ErrorProvider).GetError(CType(Member(design, "_TitleBox"), Control))), OnUi(host, Function() host.Visible))
-        OnUi(design, Sub() design.GetType().GetMethod("Close", Type.EmptyTypes).Invoke(design, Nothing))
+        Console.WriteLine("empty file name: {0}, form open: {1}, icon inside: {2}", OnUi(design, Function() CType(Member(design, "DocumentBaseErrorProvider"), ErrorProvider).GetError(CType(Member(design, "_TitleBox"), Control))), OnUi(host, Function() host.Visible),
+                          OnUi(host, Function() ErrorIconsInside(host)))
+        UserInput.Keys("Escape")
         WaitClosed(host)
     End Sub
+
+    ''' <summary>Whether the window shows error icons (an ErrorProvider's, controls named after the icon's window class), each inside it.</summary>
+    Public Function ErrorIconsInside(window As Form) As Boolean
+        Dim icons = AdministrationTry.AllControls(window).Where(Function(c) c.GetType().Name = "ErrorWindow" AndAlso c.Visible).ToList()
+        Return icons.Any() AndAlso icons.All(Function(icon) window.ClientRectangle.Contains(window.RectangleToClient(icon.RectangleToScreen(icon.ClientRectangle))))
+    End Function
 
     Private Sub CreateFile(explorer As Form)
         Dim design = OpenNewFileForm(explorer)
         Dim host = OnUi(design, Function() design.FindForm())
-        OnUi(design, Sub()
-                         CType(Member(design, "_TitleBox"), TextBox).Text = "2026-0003 Merger"
-                         CType(Member(design, "_DescriptionBox"), TextBox).Text = "Due diligence of the merger"
-                         SaveButton(design).PerformClick()
-                     End Sub)
+        UserInput.TypeInto(CType(Member(design, "_TitleBox"), Control), "2026-0003 Merger")
+        UserInput.TypeInto(CType(Member(design, "_DescriptionBox"), Control), "Due diligence of the merger")
+        UserInput.Press(SaveButton(design))
         WaitClosed(host)
-        Console.WriteLine("file created: " & Children(explorer, SelectNode(explorer, "Example Ltd", "Legal")))
+        Console.WriteLine("file created: " & WaitForText(Function() Children(explorer, SelectNode(explorer, "Example Ltd", "Legal")), "Merger"))
     End Sub
 
     Private Sub CreateFolder(explorer As Form)
         SelectNode(explorer, "Example Ltd", "Legal", "2026-0003 Merger")
-        Click(explorer, "FolderFileButtonItem")
+        Click(explorer, "NewItemsButton", "FolderFileButtonItem")
         Dim host = WaitFor("DocumentBaseHost")
-        OnUi(host, Sub()
-                       Dim field = host.Controls.OfType(Of Control)().First(Function(c) c.GetType().Name = "FileFolderEditField")
-                       CType(Member(field, "_NameBox"), TextBox).Text = "Correspondence"
-                       SaveButton(field).PerformClick()
-                   End Sub)
+        Dim field = OnUi(host, Function() host.Controls.OfType(Of Control)().First(Function(c) c.GetType().Name = "FileFolderEditField"))
+        UserInput.TypeInto(CType(Member(field, "_NameBox"), Control), "Correspondence")
+        UserInput.Press(SaveButton(field))
         WaitClosed(host)
-        Console.WriteLine("folder created: " & Children(explorer, SelectNode(explorer, "Example Ltd", "Legal", "2026-0003 Merger")))
+        Console.WriteLine("folder created: " & WaitForText(Function() Children(explorer, SelectNode(explorer, "Example Ltd", "Legal", "2026-0003 Merger")), "Correspondence"))
     End Sub
 
-    ''' <summary>The properties window of a document of the tree, opened from the ribbon on its metadata.</summary>
+    ''' <summary>The properties window of a document of the tree, opened from the ribbon on its metadata, closed with Escape.</summary>
     Private Sub ShowProperties(explorer As Form)
         SelectDocument(explorer, "Lease agreement", "Example Ltd", "Legal", "Contracts", "2026-0001 Office lease")
         Click(explorer, "PropertiesButtonItem")
         Dim host = WaitFor("DocumentBaseHost")
         Console.WriteLine("properties window: " & OnUi(host, Function() host.Text & ": " & ExplorerTry.Texts(host)))
-        OnUi(host, Sub() host.Close())
+        UserInput.Keys("Escape")
         WaitClosed(host)
     End Sub
 
@@ -218,10 +235,10 @@ Public Module DocumentJobsTry
 
     Private Sub ImportDocument(explorer As Form)
         SelectNode(explorer, "Example Ltd", "Legal", "2026-0003 Merger")
-        Click(explorer, "UploadDocumentButton")
+        Click(explorer, "NewDocumentButton", "UploadDocumentButton")
         PickFile(LocalFile("Merger plan.txt", "Plan of the merger, first version"))
         Dim host = WaitFor("DocumentBaseHost")
-        OnUi(host, Sub() SaveButton(host.Controls.OfType(Of Control)().First(Function(c) c.GetType().Name = "DocumentFormDesign")).PerformClick())
+        UserInput.Press(SaveButton(OnUi(host, Function() host.Controls.OfType(Of Control)().First(Function(c) c.GetType().Name = "DocumentFormDesign"))))
         WaitClosed(host)
         Console.WriteLine("document imported: " & WaitForText(Function() GridItems(explorer), "Merger plan"))
     End Sub
@@ -229,40 +246,45 @@ Public Module DocumentJobsTry
     ''' <summary>A document registration (a document of the default type, without content) made in a folder from the ribbon.</summary>
     Private Sub CreateRegistration(explorer As Form)
         SelectNode(explorer, "Example Ltd", "Legal", "2026-0003 Merger", "Correspondence")
-        Click(explorer, "DocumentRegistrationButtonItem")
+        Click(explorer, "NewDocumentButton", "DocumentRegistrationButtonItem")
         Dim host = WaitFor("DocumentBaseHost")
-        OnUi(host, Sub()
-                       Dim design = host.Controls.OfType(Of Control)().First(Function(c) c.GetType().Name = "DocumentFormDesign")
-                       CType(Member(design, "_TitleBox"), TextBox).Text = "Board minutes"
-                       SaveButton(design).PerformClick()
-                   End Sub)
+        Dim design = OnUi(host, Function() host.Controls.OfType(Of Control)().First(Function(c) c.GetType().Name = "DocumentFormDesign"))
+        UserInput.TypeInto(CType(Member(design, "_TitleBox"), Control), "Board minutes")
+        UserInput.Press(SaveButton(design))
         WaitClosed(host)
         Console.WriteLine("document registered: " & WaitForText(Function() GridItems(explorer), "Board minutes"))
     End Sub
 
-    ''' <summary>Selects the row named name in the explorer grid of the tree node at path (the grid gets the focus).</summary>
+    ''' <summary>Clicks the row named name in the explorer grid of the tree node at path (the grid gets the focus).</summary>
     Public Sub SelectDocument(explorer As Form, name As String, ParamArray path As String())
         SelectNode(explorer, path)
         WaitForText(Function() GridItems(explorer), name)
         Dim grid As Object = Member(explorer, "OUTreeExplorer")
-        OnUi(explorer, Sub()
-                           Dim row = Enumerable.Range(0, CInt(grid.RowsCount)).First(Function(i) CStr(grid.GetOuItemByRowIndex(i).ItemName) = name)
-                           CType(grid.OUTreeExplorerDataGridView, Control).Focus()
-                           grid.SetSelectedRowIndex(row)
-                       End Sub)
+        Dim view = OnUi(explorer, Function() CType(grid.OUTreeExplorerDataGridView, DataGridView))
+        Dim cell = OnUi(explorer, Function()
+                                      Dim row = Enumerable.Range(0, CInt(grid.RowsCount)).First(Function(i) CStr(grid.GetOuItemByRowIndex(i).ItemName) = name)
+                                      view.FirstDisplayedScrollingRowIndex = row
+                                      Return view.GetCellDisplayRectangle(0, row, False)
+                                  End Function)
+        UserInput.ClickAt(view, New Drawing.Point(cell.X + 10, cell.Y + cell.Height \ 2))
+        WaitUntil(Function() OnUi(explorer, Function()
+                                                Dim item As Object = Member(explorer, "OUItem")
+                                                Return item IsNot Nothing AndAlso CStr(item.ItemName) = name
+                                            End Function))
+        Threading.Thread.Sleep(500)
     End Sub
 
     ''' <summary>
     ''' The file the client fetched to the local work folder and had the system open, with its text:
     ''' the system here (Mono) has no program to open a document with, so the client's own message
-    ''' names the file; it is closed. "(nothing)" while no such message shows.
+    ''' names the file; its OK is clicked. "(nothing)" while no such message shows.
     ''' </summary>
     Public Function OpenedFiles() As String
-        Dim box = Application.OpenForms.Cast(Of Form)().ToList().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm")
+        Dim box = Application.OpenForms.Cast(Of Form)().ToList().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm" AndAlso f.Visible)
         If box Is Nothing Then Return "(nothing)"
         Dim opened = FormText(box).Split(ControlChars.Lf).Last().Trim()
         If Not File.Exists(opened) Then Return "(nothing)"
-        OnUi(box, Sub() box.Close())
+        Answer(box, "OK")
         _LastOpened = opened
         Return Path.GetFileName(opened) & " = " & File.ReadAllText(opened)
     End Function
@@ -273,11 +295,9 @@ Public Module DocumentJobsTry
         SelectDocument(explorer, "Merger plan", "Example Ltd", "Legal", "2026-0003 Merger")
         Click(explorer, "PropertiesButtonItem")
         Dim host = WaitFor("DocumentBaseHost")
-        OnUi(host, Sub()
-                       Dim design = host.Controls.OfType(Of Control)().First(Function(c) c.GetType().Name = "DocumentFormDesign")
-                       CType(Member(design, "_DescriptionBox"), TextBox).Text = "Steps and dates of the merger"
-                       SaveButton(design).PerformClick()
-                   End Sub)
+        Dim design = OnUi(host, Function() host.Controls.OfType(Of Control)().First(Function(c) c.GetType().Name = "DocumentFormDesign"))
+        UserInput.TypeInto(CType(Member(design, "_DescriptionBox"), Control), "Steps and dates of the merger")
+        UserInput.Press(SaveButton(design))
         WaitClosed(host)
         Console.WriteLine("properties saved")
     End Sub
@@ -288,11 +308,20 @@ Public Module DocumentJobsTry
         Console.WriteLine("opened: " & WaitForText(AddressOf OpenedFiles, "Merger plan"))
     End Sub
 
+    ''' <summary>Checked out from the ribbon; the ribbon then offers Check in in Check out's place.</summary>
     Private Sub CheckOutDocument(explorer As Form)
         SelectDocument(explorer, "Merger plan", "Example Ltd", "Legal", "2026-0003 Merger")
         Click(explorer, "CheckOutButtonItem")
         Console.WriteLine("checked out: " & WaitForText(AddressOf OpenedFiles, "Merger plan"))
+        SelectDocument(explorer, "Merger plan", "Example Ltd", "Legal", "2026-0003 Merger")
+        Console.WriteLine("check in shown: {0}, check out shown: {1}", Shown(explorer, "CheckInButtonItem"), Shown(explorer, "CheckOutButtonItem"))
     End Sub
+
+    ''' <summary>Whether the ribbon item is shown and enabled.</summary>
+    Public Function Shown(explorer As Form, itemName As String) As Boolean
+        Dim item = CType(Member(explorer, itemName), DevComponents.DotNetBar.BaseItem)
+        Return OnUi(explorer, Function() item.Visible AndAlso item.Enabled)
+    End Function
 
     ''' <summary>The check-out file edited, then checked in as a new version through the check-in dialog, then opened again.</summary>
     Private Sub CheckInDocument(explorer As Form)
@@ -300,30 +329,50 @@ Public Module DocumentJobsTry
         SelectDocument(explorer, "Merger plan", "Example Ltd", "Legal", "2026-0003 Merger")
         Click(explorer, "CheckInButtonItem")
         Dim dialog = WaitFor("CheckInUndoCheckOut")
-        OnUi(dialog, Sub()
-                         CType(Member(dialog, "_CommentBox"), TextBox).Text = "Dates agreed"
-                         CType(Member(dialog, "_OkButton"), Button).PerformClick()
-                     End Sub)
+        UserInput.TypeInto(CType(Member(dialog, "_CommentBox"), Control), "Dates agreed")
+        UserInput.Press(CType(Member(dialog, "_OkButton"), Control))
         WaitClosed(dialog)
+        CloseMessage()
         OpenDocument(explorer)
+    End Sub
+
+    ''' <summary>Prints and clicks away the message the client shows after a job, if one shows within a few seconds.</summary>
+    Public Sub CloseMessage()
+        Dim box As Form = Nothing
+        Try
+            box = WaitFor("MessageBoxForm", 4)
+        Catch ex As TimeoutException
+            Return
+        End Try
+        Console.WriteLine("message: " & FormText(box).Replace(vbCrLf, " ").Replace(vbLf, " "))
+        Answer(box, "OK")
     End Sub
 
     Private Sub VersionHistory(explorer As Form)
         SelectDocument(explorer, "Merger plan", "Example Ltd", "Legal", "2026-0003 Merger")
-        Click(explorer, "VersionsFormButtonItem")
+        Click(explorer, "VersionsButtonItem", "VersionsFormButtonItem")
         Dim form = WaitFor("DocumentVersionsForm")
         Console.WriteLine("versions: " & OnUi(form, Function() String.Join(" | ", CType(Member(form, "_List"), ListView).Items.Cast(Of ListViewItem)().Select(Function(i) String.Join(" ", i.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(s) s.Text))))))
-        OnUi(form, Sub() form.Close())
+        UserInput.Press(OnUi(form, Function() CType(form.CancelButton, Button)))
+        WaitClosed(form)
     End Sub
 
+    ''' <summary>Checked out again, then the check-in window's undo check-out, confirmed: the document is free and as it was.</summary>
     Private Sub UndoCheckOut(explorer As Form)
         SelectDocument(explorer, "Merger plan", "Example Ltd", "Legal", "2026-0003 Merger")
         Click(explorer, "CheckOutButtonItem")
         WaitForText(AddressOf OpenedFiles, "Merger plan")
-        explorer.BeginInvoke(New MethodInvoker(Sub() explorer.GetType().GetMethod("Document_UndoCheckOut", Flags).Invoke(explorer, {Member(explorer, "OUItem"), Tree(explorer), Member(explorer, "OUTreeExplorer")})))
-        Dim dialog = WaitFor("CheckInUndoCheckOut")
-        OnUi(dialog, Sub() CType(Member(dialog, "_OkButton"), Button).PerformClick())
-        WaitClosed(dialog)
+        SelectDocument(explorer, "Merger plan", "Example Ltd", "Legal", "2026-0003 Merger")
+        Click(explorer, "CheckInButtonItem")
+        Dim checkIn = WaitFor("CheckInUndoCheckOut")
+        UserInput.Press(CType(Member(checkIn, "_UndoCheckOutButton"), Control))
+        WaitClosed(checkIn)
+        Dim confirm = WaitFor("CheckInUndoCheckOut")
+        Console.WriteLine("undo check-out window: " & OnUi(confirm, Function() confirm.Text))
+        UserInput.Press(CType(Member(confirm, "_OkButton"), Control))
+        WaitClosed(confirm)
+        SelectDocument(explorer, "Merger plan", "Example Ltd", "Legal", "2026-0003 Merger")
+        Console.WriteLine("after undo: check out shown: {0}", Shown(explorer, "CheckOutButtonItem"))
         OpenDocument(explorer)
     End Sub
 
@@ -331,48 +380,75 @@ Public Module DocumentJobsTry
     Private Sub DeleteDocument(explorer As Form)
         SelectDocument(explorer, "Floor plan", "Example Ltd", "Legal", "Contracts", "2026-0001 Office lease")
         Click(explorer, "DeleteButtonItem")
-        Dim box = WaitFor("MessageBoxForm")
-        OnUi(box, Sub() box.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "Yes").PerformClick())
+        Answer(WaitFor("MessageBoxForm"), "Yes")
         Console.WriteLine("deleted: " & WaitForText(Function() GridItems(explorer), "Lease agreement, Draft lease amendment"))
     End Sub
 
-    ''' <summary>A check-in of a document the other user has checked out: the client's message, nothing saved.</summary>
+    ''' <summary>A document the other user has checked out: the ribbon offers demo no check-in of it.</summary>
     Private Sub CheckInOfAnotherUsersDocument(explorer As Form)
         SelectDocument(explorer, "Draft lease amendment", "Example Ltd", "Legal", "Contracts", "2026-0001 Office lease")
-        Click(explorer, "CheckInButtonItem")
-        Dim box = WaitFor("MessageBoxForm")
-        Console.WriteLine("check-in refused: " & FormText(box))
-        OnUi(box, Sub() CType(box.AcceptButton, Button).PerformClick())
-        WaitClosed(box)
+        Console.WriteLine("check in shown for second's check-out: {0}, check out: {1}", Shown(explorer, "CheckInButtonItem"), Shown(explorer, "CheckOutButtonItem"))
     End Sub
 
 #End Region
 
 #Region " Helpers "
 
-    ''' <summary>Clicks the ribbon button of the main window without waiting (its job may open a modal window).</summary>
-    Public Sub Click(explorer As Form, buttonName As String)
-        explorer.BeginInvoke(New MethodInvoker(Sub() CType(Member(explorer, buttonName), DevComponents.DotNetBar.BaseItem).RaiseClick()))
+    ''' <summary>Clicks the ribbon button of the main window (and then each item of the menu it opens, in turn) as a user does.</summary>
+    Public Sub Click(explorer As Form, ParamArray itemNames As String())
+        For Each name In itemNames
+            UserInput.Press(CType(Member(explorer, name), DevComponents.DotNetBar.BaseItem))
+            Threading.Thread.Sleep(500)
+        Next
+    End Sub
+
+    ''' <summary>Clicks the button of that text in the window (a message box's Yes, OK ...).</summary>
+    Public Sub Answer(box As Form, text As String)
+        UserInput.Press(OnUi(box, Function() AdministrationTry.AllControls(box).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = text)))
+        Threading.Thread.Sleep(500)
     End Sub
 
     Public Function Tree(explorer As Form) As DevComponents.AdvTree.AdvTree
         Return CType(Member(explorer, "OUTree"), DevComponents.AdvTree.AdvTree)
     End Function
 
-    ''' <summary>Selects the tree node at the path of names (expanding each on the way) and returns it.</summary>
+    ''' <summary>Opens the tree node at the path of names (each expanded on the way, as its plus sign does) and clicks it; the node.</summary>
     Public Function SelectNode(explorer As Form, ParamArray path As String()) As DevComponents.AdvTree.Node
-        Return OnUi(explorer, Function()
-                                  Dim nodes = Tree(explorer).Nodes
-                                  Dim node As DevComponents.AdvTree.Node = Nothing
-                                  For Each name In path
-                                      node = nodes.Cast(Of DevComponents.AdvTree.Node)().First(Function(n) n.Text = name)
-                                      node.Expand()
-                                      nodes = node.Nodes
-                                  Next
-                                  Tree(explorer).SelectedNode = node
-                                  Return node
-                              End Function)
+        Dim node = OnUi(explorer, Function()
+                                      Dim nodes = Tree(explorer).Nodes
+                                      Dim found As DevComponents.AdvTree.Node = Nothing
+                                      For i = 0 To path.Length - 1
+                                          Dim name = path(i)
+                                          found = nodes.Cast(Of DevComponents.AdvTree.Node)().First(Function(n) n.Text = name)
+                                          If i < path.Length - 1 Then found.Expand()
+                                          nodes = found.Nodes
+                                      Next
+                                      found.EnsureVisible()
+                                      Return found
+                                  End Function)
+        If OnUi(explorer, Function() Tree(explorer).SelectedNode Is node) AndAlso path.Length > 1 Then
+            ' A node clicked again is not selected anew (its lists are not read again): its parent first.
+            UserInput.ClickAt(Tree(explorer), OnUi(explorer, Function() Center(node.Parent.Bounds)))
+            WaitUntil(Function() OnUi(explorer, Function() Tree(explorer).SelectedNode Is node.Parent))
+            Threading.Thread.Sleep(500)
+        End If
+        UserInput.ClickAt(Tree(explorer), OnUi(explorer, Function() Center(node.Bounds)))
+        WaitUntil(Function() OnUi(explorer, Function() Tree(explorer).SelectedNode Is node))
+        Threading.Thread.Sleep(1000)
+        Return node
     End Function
+
+    Private Function Center(bounds As Drawing.Rectangle) As Drawing.Point
+        Return New Drawing.Point(bounds.X + Math.Min(bounds.Width \ 2, 30), bounds.Y + bounds.Height \ 2)
+    End Function
+
+    ''' <summary>Waits up to half a minute for done.</summary>
+    Public Sub WaitUntil(done As Func(Of Boolean))
+        Dim stopAt = DateTime.Now.AddSeconds(30)
+        While Not done() AndAlso DateTime.Now < stopAt
+            Threading.Thread.Sleep(200)
+        End While
+    End Sub
 
     ''' <summary>"children of Name: a, b" of the tree node as the tree shows them now.</summary>
     Public Function Children(explorer As Form, node As DevComponents.AdvTree.Node) As String
@@ -385,18 +461,16 @@ Public Module DocumentJobsTry
         Return OnUi(explorer, Function() $"documents of {Tree(explorer).SelectedNode.Text}: " & String.Join(", ", Enumerable.Range(0, CInt(grid.RowsCount)).Select(Function(i) CStr(grid.GetOuItemByRowIndex(i).ItemName))))
     End Function
 
-    ''' <summary>Picks path in the open-file dialog the job shows (Mono's dialog form) and opens it.</summary>
+    ''' <summary>Types path into the file name box of the open-file dialog the job shows (Mono's dialog form) and clicks Open.</summary>
     Public Sub PickFile(path As String)
         Dim form = WaitFor("DialogForm")
-        OnUi(form, Sub()
-                       Dim dialog = form.GetType().GetField("owner", Flags).GetValue(form)
-                       CType(Member(dialog, "fileNameComboBox"), ComboBox).Text = path
-                       CType(Member(dialog, "openSaveButton"), Button).PerformClick()
-                   End Sub)
+        Dim dialog = form.GetType().GetField("owner", Flags).GetValue(form)
+        UserInput.TypeInto(CType(Member(dialog, "fileNameComboBox"), Control), path)
+        UserInput.Press(CType(Member(dialog, "openSaveButton"), Control))
     End Sub
 
     Public Function SaveButton(container As Control) As Button
-        Return container.Controls.OfType(Of Button)().First(Function(b) b.Dock = DockStyle.Bottom)
+        Return OnUi(container, Function() container.Controls.OfType(Of Button)().First(Function(b) b.Dock = DockStyle.Bottom))
     End Function
 
     ''' <summary>The open form of that class once shown; after seconds the open forms are named in the exception.</summary>
@@ -404,7 +478,10 @@ Public Module DocumentJobsTry
         Dim stopAt = DateTime.Now.AddSeconds(seconds)
         While DateTime.Now < stopAt
             Dim found = Application.OpenForms.Cast(Of Form)().ToList().FirstOrDefault(Function(f) f.GetType().Name = typeName AndAlso f.Visible)
-            If found IsNot Nothing Then Return found
+            If found IsNot Nothing Then
+                Threading.Thread.Sleep(500)
+                Return found
+            End If
             Threading.Thread.Sleep(200)
         End While
         Throw New TimeoutException($"No {typeName}; open: {OpenForms()}")
@@ -424,7 +501,11 @@ Public Module DocumentJobsTry
     Public Sub WaitClosed(form As Form, Optional seconds As Integer = 30)
         Dim stopAt = DateTime.Now.AddSeconds(seconds)
         While DateTime.Now < stopAt
-            If form.IsDisposed OrElse Not form.IsHandleCreated OrElse Not OnUi(form, Function() form.Visible) Then Return
+            Try
+                If form.IsDisposed OrElse Not form.IsHandleCreated OrElse Not OnUi(form, Function() form.Visible) Then Return
+            Catch ex As Exception When TypeOf ex Is InvalidOperationException OrElse TypeOf ex Is ObjectDisposedException
+                Return ' the window's handle went while it was asked: it closed
+            End Try
             Threading.Thread.Sleep(200)
         End While
         Throw New TimeoutException($"{form.GetType().Name} stays open; open: {OpenForms()}")

@@ -26,6 +26,22 @@ Public Class ExplorerTests
             If Not server.HasExited Then server.Kill()
         End Try
     End Sub
+
+    ''' <summary>second, an ordinary user without stored preferences, logs in: they are made for the screen and saved.</summary>
+    <Fact>
+    Public Sub LogIn_OfAUserWithoutStoredPreferencesOpensTheMainWindowAndSavesThem()
+        Dim port = ServerStandIn.FreePort()
+        Dim data = ServerStandIn.CopyData()
+        Dim server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("ExplorerTests.second.server.log"))
+        Try
+            Dim output = ExplorerTry.RunInOwnProcess(port, "explorer@second")
+            Assert.Contains("user: second", output)
+            Assert.Contains("documents of 2026-0001 Office lease: Lease agreement, Floor plan", output)
+        Finally
+            If Not server.HasExited Then server.Kill()
+        End Try
+        Assert.Single(XDocument.Load(data).Root.Element("records").Elements("UserPreferences"), Function(p) CStr(p.Attribute("userId")) = "2")
+    End Sub
 End Class
 
 ''' <summary>
@@ -120,15 +136,19 @@ Public Module ExplorerTry
         End Try
     End Function
 
-    ''' <summary>Answers the login form, then reads the main window; prints a line for each finding.</summary>
+    ''' <summary>
+    ''' Answers the login form as a person does (account and password typed, OK clicked: demo/demo, or the
+    ''' account after an @ in the job, its password the same), then reads the main window; prints a line for each finding.
+    ''' </summary>
     Private Sub Drive(job As String)
         Try
+            Dim account = If(job.Contains("@"), job.Substring(job.IndexOf("@"c) + 1), "demo")
+            job = job.Split("@"c)(0)
             Dim login = WaitForForm("LoginForm")
-            login.Invoke(New MethodInvoker(Sub()
-                             CType(login.GetType().GetField("_AccountTextBox", Flags).GetValue(login), TextBox).Text = "demo"
-                             CType(login.GetType().GetField("_PasswordTextBox", Flags).GetValue(login), TextBox).Text = "demo"
-                             CType(login.AcceptButton, Button).PerformClick()
-                         End Sub))
+            Threading.Thread.Sleep(1000)
+            UserInput.TypeInto(CType(login.GetType().GetField("_AccountTextBox", Flags).GetValue(login), TextBox), account)
+            UserInput.TypeInto(CType(login.GetType().GetField("_PasswordTextBox", Flags).GetValue(login), TextBox), account)
+            UserInput.Press(CType(login.Invoke(New Func(Of Object)(Function() login.AcceptButton)), Button))
             Dim explorer = WaitForForm("GartaNiaExplorer")
             Threading.Thread.Sleep(5000)
             If job <> "explorer" Then
@@ -138,13 +158,12 @@ Public Module ExplorerTry
             End If
             Dim tree = CType(explorer.GetType().GetProperty("OUTree", Flags).GetValue(explorer), DevComponents.AdvTree.AdvTree)
             Dim root = CType(explorer.Invoke(New Func(Of Object)(Function() tree.Nodes(0))), DevComponents.AdvTree.Node)
+            Console.WriteLine("user: " & CStr(explorer.Invoke(New Func(Of String)(Function() GartaNia.Client.Common.MyApplication.Provider.CurrentUser.Account))))
             Console.WriteLine("tree: " & root.Text)
             Dim legal = ShowChildren(explorer, root, "Legal")
-            Dim file = ShowChildren(explorer, ShowChildren(explorer, legal, "Contracts"), "2026-0001 Office lease")
-            explorer.Invoke(New MethodInvoker(Sub() tree.SelectedNode = file))
-            Threading.Thread.Sleep(5000)
-            Dim grid As Object = explorer.GetType().GetProperty("OUTreeExplorer", Flags).GetValue(explorer)
-            Console.WriteLine("documents of {0}: {1}", file.Text, explorer.Invoke(New Func(Of String)(Function() String.Join(", ", Enumerable.Range(0, CInt(grid.RowsCount)).Select(Function(i) CStr(grid.GetOuItemByRowIndex(i).ItemName))))))
+            ShowChildren(explorer, ShowChildren(explorer, legal, "Contracts"), "2026-0001 Office lease")
+            Dim file = DocumentJobsTry.SelectNode(explorer, "Example Ltd", "Legal", "Contracts", "2026-0001 Office lease")
+            Console.WriteLine(DocumentJobsTry.WaitForText(Function() DocumentJobsTry.GridItems(explorer), "Floor plan"))
         Catch ex As Exception
             Console.WriteLine("failed: " & ex.ToString())
         End Try

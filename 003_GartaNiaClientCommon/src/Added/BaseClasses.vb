@@ -123,6 +123,8 @@ Namespace Global.GartaNia.Client.UserInterface.BaseClasses
             Get
                 If _ErrorProvider Is Nothing Then
                     _ErrorProvider = New System.Windows.Forms.ErrorProvider() With {.ContainerControl = Me}
+                    ' Its icons show right of the boxes (which fill the form's width): the form keeps room for them there.
+                    Padding = New System.Windows.Forms.Padding(Padding.Left, Padding.Top, Math.Max(Padding.Right, _ErrorProvider.Icon.Width + 4), Padding.Bottom)
                 End If
                 Return _ErrorProvider
             End Get
