@@ -426,6 +426,8 @@ Public Module DocumentJobsTry
                                       found.EnsureVisible()
                                       Return found
                                   End Function)
+        ' While the client works (after a check-in ...), the tree is disabled: a user waits for it.
+        WaitUntil(Function() OnUi(explorer, Function() Tree(explorer).Enabled))
         If OnUi(explorer, Function() Tree(explorer).SelectedNode Is node) AndAlso path.Length > 1 Then
             ' A node clicked again is not selected anew (its lists are not read again): its parent first.
             UserInput.ClickAt(Tree(explorer), OnUi(explorer, Function() Center(node.Parent.Bounds)))
@@ -452,7 +454,10 @@ Public Module DocumentJobsTry
 
     ''' <summary>"children of Name: a, b" of the tree node as the tree shows them now.</summary>
     Public Function Children(explorer As Form, node As DevComponents.AdvTree.Node) As String
-        Return OnUi(explorer, Function() $"children of {node.Text}: " & String.Join(", ", node.Nodes.Cast(Of DevComponents.AdvTree.Node)().Select(Function(c) c.Text)))
+        Return OnUi(explorer, Function()
+                                  node.Expand()
+                                  Return $"children of {node.Text}: " & String.Join(", ", node.Nodes.Cast(Of DevComponents.AdvTree.Node)().Select(Function(c) c.Text))
+                              End Function)
     End Function
 
     ''' <summary>"documents of Name: a, b" as the explorer grid lists them for the selected node.</summary>

@@ -1,4 +1,4 @@
-Imports System.IO
+﻿Imports System.IO
 Imports System.Windows.Forms
 
 ' The client's shortcuts, its recycle bin and favourites (issue 17) in GartaNiaExplorer behind its licence
@@ -16,7 +16,17 @@ Public Class DocumentShortcutTests
         Public Sub New()
             ' A stand-in started anew for each log-in (on the same data), so that the sessions of the
             ' log-ins before do not count as concurrent users.
-            For Each job In {"CreateFileShortcut", "CreateDocumentShortcut", "DeleteDocumentShortcut", "RestoreDocument", "AddToFavourites", "CreateFavouriteFolder", "DeleteFavouriteFolder"}
+            ' demo's own settings and favourites in this copy: a key for the add-to-favourites action (no key has it
+            ' unless a user sets one) and a favourite folder.
+            Dim document = XDocument.Load(Data)
+            Dim hotKeys = New XElement("list", New XElement("HotKey", New XAttribute("action", CInt(GartaNia.Fundamentals.Model.HotKeys.HotKey.HotKeyAction.AddToFavourites)),
+                                                                New XAttribute("keyData", CInt(Keys.Control Or Keys.Shift Or Keys.F9)), New XAttribute("nodeType", 0), New XAttribute("recordId", 0)))
+            document.Root.Element("settings").Add(New XElement("Value", New XAttribute("setting", CInt(GartaNia.Fundamentals.Model.Setting.SettingEnum.HotKeys)), New XAttribute("value", ""),
+                                                               New XAttribute("userValue", hotKeys.ToString(SaveOptions.DisableFormatting)), New XAttribute("allowUserSetting", 1)))
+            document.Root.Element("records").Add(New XElement("FavouriteFolder", New XAttribute("favouriteFolderId", 1), New XAttribute("name", "Watch list"), New XAttribute("parentId", -1),
+                                                              New XAttribute("tableId", 0), New XAttribute("userId", 1)))
+            document.Save(Data)
+            For Each job In {"CreateFileShortcut", "CreateDocumentShortcut", "DeleteDocumentShortcut", "RestoreDocument", "AddToFavourites", "RenameFavouriteFolder", "DeleteFavouriteFolder"}
                 Dim port = ServerStandIn.FreePort()
                 Dim server = ServerStandIn.Start(port, Data, ServerStandIn.LogTo($"DocumentShortcutTests.{job}.server.log"))
                 Try
@@ -70,20 +80,14 @@ Public Class DocumentShortcutTests
 
     <Fact>
     Public Sub AddToFavourites_SavesTheSelectedDocumentAmongTheUsersFavourites()
-        Assert.Contains("added to favourites: OK", _Run.Output("AddToFavourites"))
-        Assert.Contains("favourites: documents of Favourites: Lease agreement", _Run.Output("AddToFavourites"))
-        Assert.Contains("again: documents of Favourites: Lease agreement", _Run.Output("CreateFavouriteFolder"))
+        Assert.Contains("favourites: documents of Favourites: Watch list, Lease agreement", _Run.Output("AddToFavourites"))
+        Assert.Contains("again: documents of Favourites: Watch list, Lease agreement", _Run.Output("RenameFavouriteFolder"))
         Assert.Single(_Run.Records("FavouriteContent"), Function(c) CStr(c.Attribute("recordId")) = "1000" AndAlso CStr(c.Attribute("tableId")) = "10" AndAlso CStr(c.Attribute("favouriteFolderId")) = "-1" AndAlso CStr(c.Attribute("userId")) = "1")
     End Sub
 
     <Fact>
-    Public Sub CreateFavouriteFolder_ListsTheNewFolderAmongTheFavourites()
-        Assert.Contains("folder made: documents of Favourites: Watch list, Lease agreement", _Run.Output("CreateFavouriteFolder"))
-    End Sub
-
-    <Fact>
     Public Sub RenameFavouriteFolder_InItsPropertiesShowsTheNewNameInTheTreeAfterANewLogIn()
-        Assert.Contains("folder renamed: documents of Favourites: Cases to watch, Lease agreement", _Run.Output("CreateFavouriteFolder"))
+        Assert.Contains("folder renamed: documents of Favourites: Cases to watch, Lease agreement", _Run.Output("RenameFavouriteFolder"))
         Assert.Contains("again: children of Favourites: Cases to watch", _Run.Output("DeleteFavouriteFolder"))
     End Sub
 
@@ -95,52 +99,53 @@ Public Class DocumentShortcutTests
     End Sub
 End Class
 
-''' <summary>Picks the node at the path of names in the open node picker (NodeSelectForm) and presses OK.</summary>
+''' <summary>Clicks the node at the path of names in the open node picker (NodeSelectForm; each expanded on the way) and its OK.</summary>
 Public Module ShortcutTry
     Public Sub Pick(ParamArray path As String())
         Dim picker = DocumentJobsTry.WaitFor("NodeSelectForm")
         Threading.Thread.Sleep(1000)
-        OnUi(picker, Sub()
-                         Dim tree = CType(Member(picker, "TreeControl"), TreeView)
-                         Dim node As TreeNode = Nothing
-                         Dim nodes = tree.Nodes
-                         For Each name In path
-                             node = nodes.Cast(Of TreeNode)().First(Function(n) n.Text = name)
-                             node.Expand()
-                             nodes = node.Nodes
-                         Next
-                         tree.SelectedNode = node
-                         CType(Member(picker, "OKButton"), Button).PerformClick()
-                     End Sub)
+        Dim tree = CType(Member(picker, "TreeControl"), TreeView)
+        Dim place = OnUi(picker, Function()
+                                     Dim node As TreeNode = Nothing
+                                     Dim nodes = tree.Nodes
+                                     For Each name In path
+                                         node = nodes.Cast(Of TreeNode)().First(Function(n) n.Text = name)
+                                         If name IsNot path.Last() Then node.Expand()
+                                         nodes = node.Nodes
+                                     Next
+                                     node.EnsureVisible()
+                                     Return New Drawing.Point(node.Bounds.X + 10, node.Bounds.Y + node.Bounds.Height \ 2)
+                                 End Function)
+        UserInput.ClickAt(tree, place)
+        UserInput.Press(CType(Member(picker, "OKButton"), Control))
         Threading.Thread.Sleep(1000)
     End Sub
 
-    ''' <summary>Answers the open message box with the button of that text.</summary>
+    ''' <summary>Clicks the button of that text in the open message box.</summary>
     Public Sub Answer(text As String)
-        Dim box = DocumentJobsTry.WaitFor("MessageBoxForm")
-        OnUi(box, Sub() box.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = text).PerformClick())
-        Threading.Thread.Sleep(1000)
+        DocumentJobsTry.Answer(DocumentJobsTry.WaitFor("MessageBoxForm"), text)
+        Threading.Thread.Sleep(500)
     End Sub
 
     Public ReadOnly OfficeLease As String() = {"Example Ltd", "Legal", "Contracts", "2026-0001 Office lease"}
 End Module
 
-''' <summary>The file shortcut button on the unit Legal: a shortcut to the annual accounts file.</summary>
+''' <summary>The file shortcut button (New items) on the unit Legal: a shortcut to the annual accounts file.</summary>
 Public Module CreateFileShortcutTry
     Public Sub Run(explorer As Form)
         DocumentJobsTry.SelectNode(explorer, "Example Ltd", "Legal")
-        DocumentJobsTry.Click(explorer, "FileShortCutCreateButton")
+        DocumentJobsTry.Click(explorer, "NewItemsButton", "FileShortCutCreateButton")
         ShortcutTry.Pick("Example Ltd", "Finance", "2026-0002 Annual accounts")
         Console.WriteLine(DocumentJobsTry.WaitForText(Function() DocumentJobsTry.Children(explorer, DocumentJobsTry.SelectNode(explorer, "Example Ltd", "Legal")), "Annual accounts"))
     End Sub
 End Module
 
-''' <summary>The document shortcut button on the office lease file: a shortcut to the balance sheet.</summary>
+''' <summary>The document shortcut button (New) on the office lease file: a shortcut to the balance sheet.</summary>
 Public Module CreateDocumentShortcutTry
     Public Sub Run(explorer As Form)
         Console.WriteLine("again: " & DocumentJobsTry.Children(explorer, DocumentJobsTry.SelectNode(explorer, "Example Ltd", "Legal")))
         DocumentJobsTry.SelectNode(explorer, ShortcutTry.OfficeLease)
-        DocumentJobsTry.Click(explorer, "DocumentShortCutButton")
+        DocumentJobsTry.Click(explorer, "NewDocumentButton", "DocumentShortCutButton")
         ShortcutTry.Pick("Example Ltd", "Finance", "2026-0002 Annual accounts", "Balance sheet")
         Console.WriteLine(DocumentJobsTry.WaitForText(Function() DocumentJobsTry.GridItems(explorer), "Balance sheet"))
     End Sub
@@ -167,7 +172,12 @@ Public Module RestoreDocumentTry
         DocumentJobsTry.WaitForText(Function() DocumentJobsTry.GridItems(explorer), "Lease agreement, Draft lease amendment")
         DocumentJobsTry.SelectDocument(explorer, "Floor plan", "Recycle bin", "Today")
         Console.WriteLine("recycle bin: " & DocumentJobsTry.GridItems(explorer))
-        DocumentJobsTry.Click(explorer, "RestoreButtonItem")
+        Try
+            DocumentJobsTry.Click(explorer, "RestoreButtonItem")
+        Catch ex As InvalidOperationException
+            ' The recycle bin tab is not the selected one: it is clicked first.
+            DocumentJobsTry.Click(explorer, "RecycleBinRibbonTabItem", "RestoreButtonItem")
+        End Try
         Threading.Thread.Sleep(2000)
         ' Where no window is active the client tells of the restore in a message box.
         Dim notice = Application.OpenForms.Cast(Of Form)().ToList().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm" AndAlso f.Visible)
@@ -177,25 +187,27 @@ Public Module RestoreDocumentTry
     End Sub
 End Module
 
-''' <summary>The add-to-favourites key on the document Lease agreement selected in the grid; the tree's favourites node lists it.</summary>
+''' <summary>The add-to-favourites key (the one demo has set for it in this run's data) on the document Lease agreement clicked in the grid; the tree's favourites node lists it.</summary>
 Public Module AddToFavouritesTry
     Public Sub Run(explorer As Form)
         DocumentJobsTry.SelectDocument(explorer, "Lease agreement", ShortcutTry.OfficeLease)
-        Dim result = OnUi(explorer, Function() explorer.GetType().GetMethod("HotKeyDown_AddFafouriteExecute", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(explorer, Nothing))
-        Console.WriteLine("added to favourites: " & result.ToString())
+        UserInput.Keys(FavouritesTry.AddKey)
         Console.WriteLine("favourites: " & FavouritesTry.Favourites(explorer, "Lease agreement"))
     End Sub
 End Module
 
 Public Module FavouritesTry
-    ''' <summary>"documents of Favourites: ..." as the grid lists the favourites node (selected anew) once it shows expected.</summary>
+    ''' <summary>The key demo's settings give the add-to-favourites action in DocumentShortcutTests' data.</summary>
+    Public Const AddKey As String = "ctrl+shift+F9"
+
+    ''' <summary>"documents of Favourites: ..." as the grid lists the favourites node (clicked anew) once it shows expected.</summary>
     Public Function Favourites(explorer As Form, expected As String) As String
         DocumentJobsTry.SelectNode(explorer, "Example Ltd")
         DocumentJobsTry.SelectNode(explorer, "Favourites")
         Return DocumentJobsTry.WaitForText(Function() DocumentJobsTry.GridItems(explorer), expected)
     End Function
 
-    ''' <summary>Types text into the input box the job opened (the one open form with a text box) and presses its OK.</summary>
+    ''' <summary>Types text into the input box the job opened (the one open form with a text box) and clicks its OK.</summary>
     Public Sub Answer(text As String)
         Dim box As Form = Nothing
         Dim stopAt = DateTime.Now.AddSeconds(30)
@@ -203,28 +215,16 @@ Public Module FavouritesTry
             Threading.Thread.Sleep(300)
             box = Application.OpenForms.Cast(Of Form)().ToList().FirstOrDefault(Function(f) f.Visible AndAlso f.GetType().Name <> "GartaNiaExplorer" AndAlso f.Controls.OfType(Of TextBox)().Any())
         End While
-        OnUi(box, Sub()
-                      box.Controls.OfType(Of TextBox)().First().Text = text
-                      box.Controls.OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = "OK").PerformClick()
-                  End Sub)
+        UserInput.TypeInto(OnUi(box, Function() box.Controls.OfType(Of TextBox)().First()), text)
+        DocumentJobsTry.Answer(box, "OK")
         Threading.Thread.Sleep(2000)
     End Sub
 End Module
 
-''' <summary>
-''' A favourite folder made by the favourite action's job (ADD_FOLDER_FAVOURITE, run as the main window's
-''' key runs it on a workspace root node, which the data has none of), then renamed in its properties (the
-''' ribbon's button on the folder in the favourites' list).
-''' </summary>
-Public Module CreateFavouriteFolderTry
+''' <summary>demo's favourite folder "Watch list" (in this run's data) renamed in its properties (the ribbon's button on the folder in the favourites' list).</summary>
+Public Module RenameFavouriteFolderTry
     Public Sub Run(explorer As Form)
         Console.WriteLine("again: " & FavouritesTry.Favourites(explorer, "Lease agreement"))
-        Dim action = explorer.GetType().Assembly.GetType("GartaNia.Client.ActionModel.FavouriteContentAction").GetConstructor(Type.EmptyTypes).Invoke(Nothing)
-        action.Job = Global.GartaNia.Fundamentals.Enums.Job.ADD_FOLDER_FAVOURITE
-        action.Explorer = Member(explorer, "OUTreeExplorer")
-        explorer.BeginInvoke(New MethodInvoker(Sub() explorer.GetType().GetMethod("ActionBase_Execute", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(explorer, {action})))
-        FavouritesTry.Answer("Watch list")
-        Console.WriteLine("folder made: " & FavouritesTry.Favourites(explorer, "Watch list"))
         DocumentJobsTry.SelectDocument(explorer, "Watch list", "Favourites")
         DocumentJobsTry.Click(explorer, "PropertiesButtonItem")
         FavouritesTry.Answer("Cases to watch")

@@ -1,4 +1,4 @@
-Imports System.IO
+﻿Imports System.IO
 Imports System.Reflection
 Imports System.Windows.Forms
 
@@ -73,23 +73,21 @@ Public Module SearchMessages
     End Function
 End Module
 
-''' <summary>Works the quick searches of the main window and prints what each found.</summary>
+''' <summary>Works the quick searches of the main window with the mouse and keys and prints what each found.</summary>
 Public Module QuickSearchTry
-    Private ReadOnly Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic
 
     Public Sub Run(explorer As Form)
         SearchMessages.Answer(explorer)
-        Dim tree = CType(explorer.GetType().GetProperty("OUTree", Flags).GetValue(explorer), DevComponents.AdvTree.AdvTree)
-        explorer.Invoke(New MethodInvoker(Sub() tree.SelectedNode = tree.Nodes(0)))
-        Threading.Thread.Sleep(3000)
+        DocumentJobsTry.SelectNode(explorer, "Example Ltd")
         ' The quick search box of the main window: the text is looked for in the documents.
-        Dim bar As Object = explorer.GetType().GetProperty("ParentFileControl", Flags).GetValue(explorer)
+        Dim bar As Object = Member(explorer, "ParentFileControl")
         Dim before = GridItemsNow(explorer)
-        explorer.Invoke(New MethodInvoker(Sub() Member(bar, "_SearchTextBox").Text = "lease"))
-        explorer.BeginInvoke(New MethodInvoker(Sub() Member(bar, "_SearchButton").PerformClick()))
+        UserInput.TypeInto(CType(Member(bar, "_SearchTextBox"), Control), "lease")
+        UserInput.Press(CType(Member(bar, "_SearchButton"), Control))
         before = GridItems(explorer, before)
         Console.WriteLine("search box 'lease': " & before)
         ' The quick search window: a file by its number (located in the tree), then files by title.
+        Dim tree = DocumentJobsTry.Tree(explorer)
         QuickSearchFor(explorer, "2026-0002", "NumberRadioButton")
         Console.WriteLine("file number '2026-0002': " & WaitUntil(explorer, Function() If(tree.SelectedNode Is Nothing OrElse tree.SelectedNode.Text = "Example Ltd", Nothing, tree.SelectedNode.Text)))
         before = GridItemsNow(explorer)
@@ -106,18 +104,16 @@ Public Module QuickSearchTry
         Console.WriteLine("address book 'Dahl': " & String.Join(", ", contacts.Select(Function(c) c.DisplayName)))
     End Sub
 
-    ''' <summary>Opens the quick search window (its ribbon button), searches files for text in the given mode.</summary>
+    ''' <summary>Opens the quick search window (its ribbon button), types text, clicks files and the mode, and Search.</summary>
     Private Sub QuickSearchFor(explorer As Form, text As String, mode As String)
-        WaitUntil(explorer, Function() If(Application.OpenForms.Cast(Of Form)().Any(Function(f) f.Name = "QuickSearch"), Nothing, "closed"))
-        Dim button = CType(Member(explorer, "QuickSearchButtonItem"), DevComponents.DotNetBar.BaseItem)
-        explorer.BeginInvoke(New MethodInvoker(Sub() button.RaiseClick()))
+        WaitUntil(explorer, Function() If(Application.OpenForms.Cast(Of Form)().Any(Function(f) f.Name = "QuickSearch" AndAlso f.Visible), Nothing, "closed"))
+        DocumentJobsTry.Click(explorer, "QuickSearchButtonItem")
         Dim dialog = ExplorerTry.WaitForForm("QuickSearch")
-        dialog.Invoke(New MethodInvoker(Sub()
-                                            Member(dialog, "SearchTextBox").Text = text
-                                            Member(dialog, "FileSearchButton").Checked = True
-                                            Member(dialog, mode).Checked = True
-                                        End Sub))
-        dialog.BeginInvoke(New MethodInvoker(Sub() Member(dialog, "SearchButton").PerformClick()))
+        Threading.Thread.Sleep(500)
+        UserInput.TypeInto(CType(Member(dialog, "SearchTextBox"), Control), text)
+        UserInput.Press(CType(Member(dialog, "FileSearchButton"), Control))
+        UserInput.Press(CType(Member(dialog, mode), Control))
+        UserInput.Press(CType(Member(dialog, "SearchButton"), Control))
     End Sub
 
     ''' <summary>The items the explorer grid lists (names, in its order).</summary>
@@ -150,30 +146,32 @@ Public Module QuickSearchTry
 
 End Module
 
-''' <summary>Works the search tab: a free text, an invalid one and a saved search; prints what each found.</summary>
+''' <summary>Works the search tab with the mouse and keys: a free text, an invalid one and a saved search; prints what each found.</summary>
 Public Module SearchTabTry
 
     Public Sub Run(explorer As Form)
         SearchMessages.Answer(explorer)
-        Dim tree = CType(Member(explorer, "OUTree"), DevComponents.AdvTree.AdvTree)
-        explorer.Invoke(New MethodInvoker(Sub() tree.SelectedNode = tree.Nodes(0)))
-        explorer.Invoke(New MethodInvoker(Sub() CType(Member(explorer, "SearchButtonItem"), DevComponents.DotNetBar.BaseItem).RaiseClick()))
+        DocumentJobsTry.SelectNode(explorer, "Example Ltd")
+        DocumentJobsTry.Click(explorer, "SearchButtonItem")
         Dim panel = CType(Member(explorer, "SearchFilterFlowControl"), Control)
         ' The detailed result list.
-        SearchFor(explorer, panel, "2025")
+        SearchFor(panel, "2025")
         Console.WriteLine("search tab '2025': " & QuickSearchTry.WaitUntil(explorer, Function()
                                                                                        Dim results As Object = Member(explorer, "SearchResults")
                                                                                        If results Is Nothing OrElse results.RowsCount = 0 Then Return Nothing
                                                                                        Return String.Join(", ", CType(results.Items, IEnumerable).Cast(Of Object)().Select(Function(r) CStr(r.DisplayName)))
                                                                                    End Function))
-        SearchFor(explorer, panel, "-lease")
+        SearchFor(panel, "-lease")
         Console.WriteLine("search tab '-lease': " & SearchMessages.WaitFor("@General_ParameterFreeTextInvalid"))
-        ' The user's saved searches; the first one opened in the panel (double click) and run.
-        explorer.Invoke(New MethodInvoker(Sub() CType(Member(explorer, "SearchListAllButtonItem"), DevComponents.DotNetBar.BaseItem).RaiseClick()))
+        ' The user's saved searches; the first one opened in the panel (a double click on it) and run.
+        DocumentJobsTry.Click(explorer, "SearchListAllButtonItem")
         Dim saved As Object = Member(explorer, "AllSearches")
-        Console.WriteLine("saved searches: " & CStr(explorer.Invoke(New Func(Of String)(Function() String.Join(", ", CType(saved.Grid.Rows, IEnumerable).Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)))))))
-        explorer.Invoke(New MethodInvoker(Sub() GetType(DataGridView).GetMethod("OnCellDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(saved.Grid, New Object() {New DataGridViewCellEventArgs(0, 0)})))
-        SearchFor(explorer, panel, "")
+        Dim grid = OnUi(explorer, Function() CType(saved.Grid, DataGridView))
+        Console.WriteLine("saved searches: " & QuickSearchTry.WaitUntil(explorer, Function() If(grid.Visible AndAlso grid.Rows.Count > 0, String.Join(", ", grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value))), Nothing)))
+        Dim cell = OnUi(explorer, Function() grid.GetCellDisplayRectangle(0, 0, False))
+        UserInput.ClickAt(grid, New Drawing.Point(cell.X + 10, cell.Y + cell.Height \ 2), True)
+        Threading.Thread.Sleep(1000)
+        SearchFor(panel, "")
         Console.WriteLine("saved search 'Edited since November': " & QuickSearchTry.WaitUntil(explorer, Function()
                                                                                                          Dim found As IEnumerable = CType(Member(explorer, "SearchResultHierarhyItems"), IEnumerable)
                                                                                                          If found Is Nothing OrElse Not found.Cast(Of Object)().Any() Then Return Nothing
@@ -181,9 +179,9 @@ Public Module SearchTabTry
                                                                                                      End Function))
     End Sub
 
-    ''' <summary>Types text into the filter panel's free text and presses Enter there.</summary>
-    Private Sub SearchFor(explorer As Form, panel As Control, text As String)
-        explorer.Invoke(New MethodInvoker(Sub() CObj(panel).SearchText = text))
-        explorer.BeginInvoke(New MethodInvoker(Sub() GetType(Control).GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(panel, New Object() {New KeyEventArgs(Keys.Enter)})))
+    ''' <summary>Types text into the filter panel's free text box and presses Enter there.</summary>
+    Private Sub SearchFor(panel As Control, text As String)
+        UserInput.TypeInto(CType(Member(panel, "_SearchTextBox"), Control), text)
+        UserInput.Keys("Return")
     End Sub
 End Module
