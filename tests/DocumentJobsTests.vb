@@ -157,7 +157,7 @@ Public Module DocumentJobsTry
             Try
                 job.Value.Invoke(explorer)
             Catch ex As Exception
-                Console.WriteLine("{0} failed: {1}", job.Key, ex)
+                Console.WriteLine("{0} failed: {1}" & vbLf & "open: {2}", job.Key, ex, OpenForms())
                 CloseOpenDialogs(explorer)
             End Try
         Next
@@ -397,7 +397,10 @@ Public Module DocumentJobsTry
     ''' <summary>Clicks the ribbon button of the main window (and then each item of the menu it opens, in turn) as a user does.</summary>
     Public Sub Click(explorer As Form, ParamArray itemNames As String())
         For Each name In itemNames
-            UserInput.Press(CType(Member(explorer, name), DevComponents.DotNetBar.BaseItem))
+            Dim item = CType(Member(explorer, name), DevComponents.DotNetBar.BaseItem)
+            ' The ribbon follows a new selection a moment later: a user waits for the button.
+            WaitUntil(Function() OnUi(explorer, Function() item.Enabled), 10)
+            UserInput.Press(item)
             Threading.Thread.Sleep(500)
         Next
     End Sub
@@ -444,9 +447,9 @@ Public Module DocumentJobsTry
         Return New Drawing.Point(bounds.X + Math.Min(bounds.Width \ 2, 30), bounds.Y + bounds.Height \ 2)
     End Function
 
-    ''' <summary>Waits up to half a minute for done.</summary>
-    Public Sub WaitUntil(done As Func(Of Boolean))
-        Dim stopAt = DateTime.Now.AddSeconds(30)
+    ''' <summary>Waits up to seconds (half a minute) for done.</summary>
+    Public Sub WaitUntil(done As Func(Of Boolean), Optional seconds As Integer = 30)
+        Dim stopAt = DateTime.Now.AddSeconds(seconds)
         While Not done() AndAlso DateTime.Now < stopAt
             Threading.Thread.Sleep(200)
         End While

@@ -247,15 +247,24 @@ Namespace UserInterface.OU
 
         ''' <summary>Loads the row that key names again and shows it.</summary>
         Public Sub RaiseItemChanged(sender As Object, key As OUItemList.OUItemUniqueKey)
-            Dim row As OUItem = OUItemList.FirstOrDefault(Function(item) key.Matches(item))
-            If row Is Nothing OrElse Common.MyApplication.Provider Is Nothing Then Return
+            If OUItemList.Any(Function(item) key.Matches(item)) Then RefreshItem(key.Id, key.Type, False)
+        End Sub
+
+        ''' <summary>Loads the row of the object id (of nodeType) again and shows it; an object the explorer does not list is left out.</summary>
+        Public Overrides Sub RefreshItem(id As Integer, nodeType As Fundamentals.Enums.NodeType, selectItem As Boolean)
+            If Not OUItemList.Any(Function(item) item.Id = id AndAlso item.Type = nodeType) OrElse Common.MyApplication.Provider Is Nothing Then Return
             Dim reloaded As Fundamentals.Model.HierachyItems.HierarchyItem = Fundamentals.Model.HierachyItems.Organization.OrganizationItem.LoadById(
-                Common.MyApplication.Provider, key.Id, key.Type,
+                Common.MyApplication.Provider, id, nodeType,
                 Global.GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.GetLocalOffsetHoursSummer(),
                 Global.GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.GetLocalOffsetHoursWinter(),
                 ExplorerViewId, Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern,
                 Globalization.CultureInfo.CurrentCulture.DateTimeFormat.LongTimePattern, Globalization.CultureInfo.CurrentCulture.Name, False)
             If reloaded IsNot Nothing Then RefreshItem(reloaded)
+        End Sub
+
+        ''' <summary>RefreshItem in the form the main window's check-in calls; its further flags ask nothing more of this explorer's rows.</summary>
+        Public Overloads Sub RefreshItem(id As Integer, nodeType As Fundamentals.Enums.NodeType, selectItem As Boolean, keepSelection As Boolean, level As Integer, refreshPreview As Boolean)
+            RefreshItem(id, nodeType, selectItem)
         End Sub
 
         ''' <summary>Shows the rows again (the explorer's content was changed elsewhere).</summary>
