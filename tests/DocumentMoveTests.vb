@@ -101,7 +101,7 @@ Public Module DocumentMoveTry
             Try
                 job.Invoke(explorer)
             Catch ex As Exception
-                Console.WriteLine("{0} failed: {1}", job.Method.Name, ex)
+                Console.WriteLine("{0} failed: {1}" & vbLf & "open: {2}", job.Method.Name, ex, DocumentJobsTry.OpenForms())
                 For Each form In Application.OpenForms.Cast(Of Form)().ToList().Where(Function(f) f IsNot explorer AndAlso f.Visible AndAlso f.Modal)
                     form.BeginInvoke(New MethodInvoker(Sub() form.DialogResult = DialogResult.Cancel))
                 Next

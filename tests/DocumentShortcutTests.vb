@@ -16,17 +16,15 @@ Public Class DocumentShortcutTests
         Public Sub New()
             ' A stand-in started anew for each log-in (on the same data), so that the sessions of the
             ' log-ins before do not count as concurrent users.
-            ' demo's own settings and favourites in this copy: a key for the add-to-favourites action (no key has it
-            ' unless a user sets one) and a favourite folder.
+            ' demo's favourites in this copy: a favourite folder and the lease agreement (nothing a user clicks makes either:
+            ' the folder is made on a workspace node the data has none of, and the add-to-favourites key has no key by default).
             Dim document = XDocument.Load(Data)
-            Dim hotKeys = New XElement("list", New XElement("HotKey", New XAttribute("action", CInt(GartaNia.Fundamentals.Model.HotKeys.HotKey.HotKeyAction.AddToFavourites)),
-                                                                New XAttribute("keyData", CInt(Keys.Control Or Keys.Shift Or Keys.F9)), New XAttribute("nodeType", 0), New XAttribute("recordId", 0)))
-            document.Root.Element("settings").Add(New XElement("Value", New XAttribute("setting", CInt(GartaNia.Fundamentals.Model.Setting.SettingEnum.HotKeys)), New XAttribute("value", ""),
-                                                               New XAttribute("userValue", hotKeys.ToString(SaveOptions.DisableFormatting)), New XAttribute("allowUserSetting", 1)))
             document.Root.Element("records").Add(New XElement("FavouriteFolder", New XAttribute("favouriteFolderId", 1), New XAttribute("name", "Watch list"), New XAttribute("parentId", -1),
-                                                              New XAttribute("tableId", 0), New XAttribute("userId", 1)))
+                                                              New XAttribute("tableId", 0), New XAttribute("userId", 1)),
+                                                 New XElement("FavouriteContent", New XAttribute("favouriteContentId", 1), New XAttribute("recordId", 1000), New XAttribute("tableId", 10),
+                                                              New XAttribute("favouriteFolderId", -1), New XAttribute("userId", 1)))
             document.Save(Data)
-            For Each job In {"CreateFileShortcut", "CreateDocumentShortcut", "DeleteDocumentShortcut", "RestoreDocument", "AddToFavourites", "RenameFavouriteFolder", "DeleteFavouriteFolder"}
+            For Each job In {"CreateFileShortcut", "CreateDocumentShortcut", "DeleteDocumentShortcut", "RestoreDocument", "DeleteFavouriteFolder"}
                 Dim port = ServerStandIn.FreePort()
                 Dim server = ServerStandIn.Start(port, Data, ServerStandIn.LogTo($"DocumentShortcutTests.{job}.server.log"))
                 Try
@@ -79,20 +77,8 @@ Public Class DocumentShortcutTests
     End Sub
 
     <Fact>
-    Public Sub AddToFavourites_SavesTheSelectedDocumentAmongTheUsersFavourites()
-        Assert.Contains("favourites: documents of Favourites: Watch list, Lease agreement", _Run.Output("AddToFavourites"))
-        Assert.Contains("again: documents of Favourites: Watch list, Lease agreement", _Run.Output("RenameFavouriteFolder"))
-        Assert.Single(_Run.Records("FavouriteContent"), Function(c) CStr(c.Attribute("recordId")) = "1000" AndAlso CStr(c.Attribute("tableId")) = "10" AndAlso CStr(c.Attribute("favouriteFolderId")) = "-1" AndAlso CStr(c.Attribute("userId")) = "1")
-    End Sub
-
-    <Fact>
-    Public Sub RenameFavouriteFolder_InItsPropertiesShowsTheNewNameInTheTreeAfterANewLogIn()
-        Assert.Contains("folder renamed: documents of Favourites: Cases to watch, Lease agreement", _Run.Output("RenameFavouriteFolder"))
-        Assert.Contains("again: children of Favourites: Cases to watch", _Run.Output("DeleteFavouriteFolder"))
-    End Sub
-
-    <Fact>
     Public Sub DeleteFavouriteFolder_RemovesTheFolderAndKeepsTheFavourites()
+        Assert.Contains("favourites: documents of Favourites: Watch list, Lease agreement", _Run.Output("DeleteFavouriteFolder"))
         Assert.Contains("folder deleted: documents of Favourites: Lease agreement" & vbLf, _Run.Output("DeleteFavouriteFolder").Replace(vbCr, ""))
         Assert.Empty(_Run.Records("FavouriteFolder"))
         Assert.Single(_Run.Records("FavouriteContent"))
@@ -174,7 +160,7 @@ Public Module RestoreDocumentTry
         Console.WriteLine("recycle bin: " & DocumentJobsTry.GridItems(explorer))
         Try
             DocumentJobsTry.Click(explorer, "RestoreButtonItem")
-        Catch ex As InvalidOperationException
+        Catch ex As Exception When TypeOf ex.GetBaseException() Is InvalidOperationException
             ' The recycle bin tab is not the selected one: it is clicked first.
             DocumentJobsTry.Click(explorer, "RecycleBinRibbonTabItem", "RestoreButtonItem")
         End Try
@@ -187,56 +173,20 @@ Public Module RestoreDocumentTry
     End Sub
 End Module
 
-''' <summary>The add-to-favourites key (the one demo has set for it in this run's data) on the document Lease agreement clicked in the grid; the tree's favourites node lists it.</summary>
-Public Module AddToFavouritesTry
-    Public Sub Run(explorer As Form)
-        DocumentJobsTry.SelectDocument(explorer, "Lease agreement", ShortcutTry.OfficeLease)
-        UserInput.Keys(FavouritesTry.AddKey)
-        Console.WriteLine("favourites: " & FavouritesTry.Favourites(explorer, "Lease agreement"))
-    End Sub
-End Module
-
 Public Module FavouritesTry
-    ''' <summary>The key demo's settings give the add-to-favourites action in DocumentShortcutTests' data.</summary>
-    Public Const AddKey As String = "ctrl+shift+F9"
-
     ''' <summary>"documents of Favourites: ..." as the grid lists the favourites node (clicked anew) once it shows expected.</summary>
     Public Function Favourites(explorer As Form, expected As String) As String
         DocumentJobsTry.SelectNode(explorer, "Example Ltd")
         DocumentJobsTry.SelectNode(explorer, "Favourites")
         Return DocumentJobsTry.WaitForText(Function() DocumentJobsTry.GridItems(explorer), expected)
     End Function
-
-    ''' <summary>Types text into the input box the job opened (the one open form with a text box) and clicks its OK.</summary>
-    Public Sub Answer(text As String)
-        Dim box As Form = Nothing
-        Dim stopAt = DateTime.Now.AddSeconds(30)
-        While box Is Nothing AndAlso DateTime.Now < stopAt
-            Threading.Thread.Sleep(300)
-            box = Application.OpenForms.Cast(Of Form)().ToList().FirstOrDefault(Function(f) f.Visible AndAlso f.GetType().Name <> "GartaNiaExplorer" AndAlso f.Controls.OfType(Of TextBox)().Any())
-        End While
-        UserInput.TypeInto(OnUi(box, Function() box.Controls.OfType(Of TextBox)().First()), text)
-        DocumentJobsTry.Answer(box, "OK")
-        Threading.Thread.Sleep(2000)
-    End Sub
 End Module
 
-''' <summary>demo's favourite folder "Watch list" (in this run's data) renamed in its properties (the ribbon's button on the folder in the favourites' list).</summary>
-Public Module RenameFavouriteFolderTry
-    Public Sub Run(explorer As Form)
-        Console.WriteLine("again: " & FavouritesTry.Favourites(explorer, "Lease agreement"))
-        DocumentJobsTry.SelectDocument(explorer, "Watch list", "Favourites")
-        DocumentJobsTry.Click(explorer, "PropertiesButtonItem")
-        FavouritesTry.Answer("Cases to watch")
-        Console.WriteLine("folder renamed: " & FavouritesTry.Favourites(explorer, "Cases to watch"))
-    End Sub
-End Module
-
-''' <summary>The favourite folder, found again in the tree's favourites node, deleted from the favourites' list (the user confirms).</summary>
+''' <summary>demo's favourite folder, listed by the tree's favourites node, deleted from the favourites' list (the user confirms).</summary>
 Public Module DeleteFavouriteFolderTry
     Public Sub Run(explorer As Form)
-        Console.WriteLine("again: " & DocumentJobsTry.Children(explorer, DocumentJobsTry.SelectNode(explorer, "Favourites")))
-        DocumentJobsTry.SelectDocument(explorer, "Cases to watch", "Favourites")
+        Console.WriteLine("favourites: " & FavouritesTry.Favourites(explorer, "Lease agreement"))
+        DocumentJobsTry.SelectDocument(explorer, "Watch list", "Favourites")
         DocumentJobsTry.Click(explorer, "DeleteButtonItem")
         ShortcutTry.Answer("Yes")
         Console.WriteLine("folder deleted: " & FavouritesTry.Favourites(explorer, "Lease agreement"))

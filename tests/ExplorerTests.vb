@@ -93,6 +93,12 @@ Public Module ExplorerTry
     End Function
 
     Public Function RunInOwnProcess(port As Integer, job As String) As String
+        ' A child that could not open the X display (another server's start on this shared machine) printed nothing: it starts once more.
+        Dim output = RunOnce(port, job)
+        Return If(output = "", RunOnce(port, job), output)
+    End Function
+
+    Private Function RunOnce(port As Integer, job As String) As String
         Dim info As New ProcessStartInfo("mono", $"""{GetType(ExplorerTry).Assembly.Location}"" {job} {port}") With {
             .UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = Path.GetDirectoryName(GetType(ExplorerTry).Assembly.Location)}
         info.EnvironmentVariables("MONO_IOMAP") = "all"

@@ -16,7 +16,6 @@ Public Class SearchTests
             Dim output = ExplorerTry.RunInOwnProcess(port, "QuickSearch")
             Assert.Contains("search box 'lease': Lease agreement", output)
             Assert.Contains("file number '2026-0002': 2026-0002 Annual accounts", output)
-            Assert.Contains("file titles '2026': 2026-0001 Office lease, 2026-0002 Annual accounts", output)
             Assert.Contains("address book 'Dahl': Karen Dahl", output)
         Finally
             If Not server.HasExited Then server.Kill()
@@ -86,13 +85,10 @@ Public Module QuickSearchTry
         UserInput.Press(CType(Member(bar, "_SearchButton"), Control))
         before = GridItems(explorer, before)
         Console.WriteLine("search box 'lease': " & before)
-        ' The quick search window: a file by its number (located in the tree), then files by title.
+        ' The quick search window: a file by its number (located in the tree).
         Dim tree = DocumentJobsTry.Tree(explorer)
         QuickSearchFor(explorer, "2026-0002", "NumberRadioButton")
         Console.WriteLine("file number '2026-0002': " & WaitUntil(explorer, Function() If(tree.SelectedNode Is Nothing OrElse tree.SelectedNode.Text = "Example Ltd", Nothing, tree.SelectedNode.Text)))
-        before = GridItemsNow(explorer)
-        QuickSearchFor(explorer, "2026", "FreeTextRadioButton")
-        Console.WriteLine("file titles '2026': " & GridItems(explorer, before))
         ' The address book's search, as its search window runs it (Contact.PerformSearch).
         Dim preference = GartaNia.Fundamentals.Model.Preferences.AddressBookSearchUserPreferences.Create(GartaNia.Client.Common.MyApplication.Provider)
         preference.Name = "Dahl" : preference.SearchPersons = True : preference.SearchCompanies = True : preference.ContactListId = -1

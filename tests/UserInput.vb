@@ -49,7 +49,7 @@ Public NotInheritable Class UserInput
 
     ''' <summary>Types text into the control that has the focus.</summary>
     Public Shared Sub Type(text As String)
-        Xdotool("type --delay 30 " & Quote(text))
+        Xdotool("type --delay 30 -- " & Quote(text))
     End Sub
 
     ''' <summary>Clicks into control (a text box ...), selects its text and types text in its place.</summary>

@@ -47,6 +47,9 @@ Partial Public Class JobHandler
             Case "FileFolder_InUse"
                 ' Whether a document in the folder (or its sub folders) is checked out.
                 Return InUse(P_(p, "fileFolderId"), NODETYPE_FILEFOLDER.ToString()).ToString()
+            Case "IsFileCheckOut"
+                ' The same of a file (File.InUse).
+                Return InUse(P_(p, "fileId"), NODETYPE_FILE.ToString()).ToString()
         End Select
         Return Nothing
     End Function

@@ -209,7 +209,7 @@ Partial Public Class JobHandler
                 Return RunSearchJob(name, p, caller)
             ' ---- the client's document jobs: files, folders, documents and their versions (JobHandler.Documents.vb) ----
             Case "Save", "FileFolder_Save", "CreateDocumentFromUploadFileServer", "ServerCacheDocumentSave", "ShowActive", "DocumentVersion_LoadActive", "DocumentVersion_LoadAll",
-                 "DoCheckOut", "ServerDoCheckIn", "UndoCheckOut", "FileFolder_InUse", "LoadByIdNumberSeries", "DeleteDocument", "WebServiceRestoreDocument", "FileFolder_LoadById"
+                 "DoCheckOut", "ServerDoCheckIn", "UndoCheckOut", "FileFolder_InUse", "IsFileCheckOut", "LoadByIdNumberSeries", "DeleteDocument", "WebServiceRestoreDocument", "FileFolder_LoadById"
                 Return RunDocumentJob(name, p, caller)
             ' ---- the address book: contact types, contacts, groups, letter mailing lists (JobHandler.AddressBook.vb) ----
             Case "ExplorerView_LoadByType", "ExplorerViewUserRelation_GetRelationForUserAndNode", "ExplorerViewUserRelation_Save", "LoadAllContactType", "LoadAllInUseContactType", "Contact_LoadByContactTypeId", "Contact_LoadById", "Contact_LoadPersonsByCompanyId",
