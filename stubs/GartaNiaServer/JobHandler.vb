@@ -211,7 +211,7 @@ Partial Public Class JobHandler
                 Return RunSearchJob(name, p, caller)
             ' ---- the client's document jobs: files, folders, documents and their versions (JobHandler.Documents.vb) ----
             Case "Save", "FileFolder_Save", "CreateDocumentFromUploadFileServer", "ServerCacheDocumentSave", "ShowActive", "DocumentVersion_LoadActive", "DocumentVersion_LoadAll",
-                 "DoCheckOut", "ServerDoCheckIn", "UndoCheckOut", "FileFolder_InUse", "LoadByIdNumberSeries", "DeleteDocument", "WebServiceRestoreDocument", "FileFolder_LoadById"
+                 "DoCheckOut", "ServerDoCheckIn", "UndoCheckOut", "FileFolder_InUse", "IsFileCheckOut", "LoadByIdNumberSeries", "DeleteDocument", "WebServiceRestoreDocument", "FileFolder_LoadById"
                 Return RunDocumentJob(name, p, caller)
             ' ---- the task lists: names, in use (JobHandler.TaskLists.vb) ----
             Case "TaskList_CheckName", "TaskList_InUse"
