@@ -344,7 +344,7 @@ Partial Public Class JobHandler
     ''' document, folder, file or unit of the tree); Nothing at the top or for other tables.
     ''' </summary>
     Private Function PermissionParent(ByVal tableId As String, ByVal recordId As String) As Tuple(Of String, String)
-        Dim nodeTypes As New Dictionary(Of String, String) From {{"10", "5"}, {"3", "4"}, {"5", "3"}, {"6", "1"}, {"11", "2"}}
+        Dim nodeTypes As New Dictionary(Of String, String) From {{"10", "5"}, {"3", "4"}, {"5", "3"}, {"6", "1"}, {"11", "2"}, {"18", "52"}}
         If Not nodeTypes.ContainsKey(tableId) Then Return Nothing
         Dim node As XElement = FindNode(recordId, nodeTypes(tableId))
         If node Is Nothing Then Return Nothing

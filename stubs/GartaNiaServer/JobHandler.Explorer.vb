@@ -32,7 +32,7 @@ Partial Public Class JobHandler
                 ' on the desktop only, for the desktop count).
                 Dim user As XElement = _Data.FindUser("account", caller.UserName)
                 Return _Data.Records("AlertNotification").Count(Function(r) user IsNot Nothing AndAlso CStr(r.Attribute("userId")) = CStr(user.Attribute("userId")) AndAlso CStr(r.Attribute("isRead")) <> "1" AndAlso
-                                                                    (name = "AlertGetAlerts" OrElse CStr(r.Attribute("isDesktop")) = "1")).ToString()
+                                                                    (name = "AlertGetAlerts" OrElse (CStr(r.Attribute("isDesktop")) = "1" AndAlso r.Attribute("desktopViewed") Is Nothing))).ToString()
             Case "LoadMostRecentlyUsedDocumentsAndFiles", "LoadMostRecentlyUsedDocuments"
                 ' The user's most recently used documents and files, the newest first, as many of each as asked.
                 Dim user As XElement = _Data.FindUser("account", caller.UserName)

@@ -109,7 +109,7 @@ Partial Public Class JobHandler
                 Dim alerts As List(Of XElement) = _Data.Records("AlertNotification").Where(Function(a) Attr(a, "userId") = userId.ToString() AndAlso
                     (name = "Alert_LoadCompleted") = (a.Attribute("completed") IsNot Nothing) AndAlso
                     (name <> "Alert_LoadNew" OrElse Attr(a, "isRead") <> "1") AndAlso
-                    (name <> "AlertLoadActiveDesktopAlerts" OrElse Attr(a, "isDesktop") = "1")).ToList()
+                    (name <> "AlertLoadActiveDesktopAlerts" OrElse (Attr(a, "isDesktop") = "1" AndAlso Attr(a, "desktopViewed") = ""))).ToList()
                 If name = "Alert_LoadActive" OrElse name = "Alert_LoadNew" Then
                     ' Listed to the user: no longer new.
                     For Each alert As XElement In alerts.Where(Function(a) a.Attribute("listedByUser") Is Nothing)
@@ -182,7 +182,7 @@ Partial Public Class JobHandler
                 RemoveAgendaRecord("Committee", "id", P_(p, "id"), NODETYPE_AGENDA_COMMITTEE)
                 Return String.Empty
             Case "Agenda_CommitteeMemberLoadByCommitteeId"
-                Return ListAnswer(_Data.Records("CommitteeMember").Where(Function(m) Attr(m, "committeeId") = P_(p, "committeeId")))
+                Return ListAnswer(_Data.Records("CommitteeMember").Where(Function(m) Attr(m, "commiteeId") = P_(p, "committeeId")))
             Case "AgendaItem_Save"
                 Return SaveAgendaItem(FirstObject(P_(p, "agendaItem"))).ToString()
             Case "AgendaItem_LoadById"

@@ -8,13 +8,16 @@ Imports System.IO
 
 Partial Public Class JobHandler
 
+    ' A session not heard from for this long has ended (a client killed without logging out).
     Private Const ACTIVE_SESSION_MINUTES As Integer = 10
+    Private Const LOG_ACTION_LOGGED_OUT As Integer = 26
     Private Const NODETYPE_DOCUMENT As Integer = 5
 
     Private ReadOnly _Data As DataStore
     ' Sessions seen, by the InstanceGUID of the header: who used it and when.
     Private ReadOnly _Sessions As New Dictionary(Of String, DateTime)(StringComparer.OrdinalIgnoreCase)
     Private ReadOnly _SessionUsers As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
+    Private ReadOnly _LoggedOutUsers As New HashSet(Of String)
 
     Public Sub New(ByVal data As DataStore)
         _Data = data
@@ -57,9 +60,14 @@ Partial Public Class JobHandler
                 Dim refusal As String = String.Format("User '{0}' was not found or the password is wrong.", caller.UserName)
                 answer = ExceptionAnswer("UserNotFoundException", refusal, refusal & " (WebService.PerformAuthentication)")
             Else
-                If Not String.IsNullOrEmpty(caller.InstanceGuid) Then _Sessions(caller.InstanceGuid) = DateTime.Now
-                If Not String.IsNullOrEmpty(caller.InstanceGuid) AndAlso Not String.IsNullOrEmpty(caller.UserName) Then _SessionUsers(caller.InstanceGuid) = caller.UserName.ToLowerInvariant()
+                ' A user's calls after its log-out (the client's last saves) open no session until it logs in again.
+                If name = "User_LoadByAccount" Then _LoggedOutUsers.Remove(caller.UserName.ToLowerInvariant())
+                If Not String.IsNullOrEmpty(caller.InstanceGuid) AndAlso Not _LoggedOutUsers.Contains(caller.UserName.ToLowerInvariant()) Then
+                    _Sessions(caller.InstanceGuid) = DateTime.Now
+                    If Not String.IsNullOrEmpty(caller.UserName) Then _SessionUsers(caller.InstanceGuid) = caller.UserName.ToLowerInvariant()
+                End If
                 answer = RunJob(name, p, caller)
+                If name = "SaveLog" AndAlso IsLogOut(p) Then EndSessions(caller)
             End If
         Catch ex As Exception
             answer = ExceptionAnswer(ex.GetType().Name, ex.Message, ex.ToString())
@@ -67,6 +75,22 @@ Partial Public Class JobHandler
         Console.WriteLine("{0} {1} ({2}) {3} -> {4}", DateTime.Now.ToString("HH:mm:ss"), name, job, Brief(p), Brief(answer))
         Return answer
     End Function
+
+    ''' <summary>
+    ''' The client's log-out logs the user's LoggedOut action (LogEntry.ActionType 26): its sessions end.
+    ''' </summary>
+    Private Shared Function IsLogOut(ByVal p As Dictionary(Of String, String)) As Boolean
+        Return CStr(FirstObject(P_(p, "logEntry")).Attribute("actionId")) = LOG_ACTION_LOGGED_OUT.ToString()
+    End Function
+
+    Private Sub EndSessions(ByVal caller As CallContext)
+        Dim user As String = caller.UserName.ToLowerInvariant()
+        _LoggedOutUsers.Add(user)
+        For Each session As String In _Sessions.Keys.Where(Function(k) k = caller.InstanceGuid OrElse (_SessionUsers.ContainsKey(k) AndAlso _SessionUsers(k) = user)).ToList()
+            _Sessions.Remove(session)
+            _SessionUsers.Remove(session)
+        Next
+    End Sub
 
     Private Shared _JobNames As Dictionary(Of Integer, String)
 
@@ -273,6 +297,10 @@ Partial Public Class JobHandler
             Case "Agenda_MeetingSaveStatus", "Agenda_MeetingDelete", "Agenda_CommitteeDelete", "ExternalPublishedElement_Republish",
                  "Agenda_FolderSave", "Agenda_FolderLoadById", "Agenda_FolderDelete"
                 Return RunTabsJob(name, p, caller)
+
+            ' ---- publishing workflows, desktop alerts shown, journal items in use (JobHandler.TabsMore.vb) ----
+            Case "Workflow_LoadForExternalPublish", "AlertMarkDesktopAsViewed", "Taxonomy_InUse"
+                Return RunTabsMoreJob(name, p, caller)
 
             ' ---- moves, copies, OU folders and units, documents from templates (JobHandler.Move.vb) ----
             Case "WebServiceDocumentMove", "ExecuteMoveFile", "FileFolder_Move", "MoveOUFolder", "WebServiceCopy", "SaveOUFolder", "OrganizationalUnitFolder_InUse", "DeleteOUFolder",

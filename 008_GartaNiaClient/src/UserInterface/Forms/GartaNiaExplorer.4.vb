@@ -184,7 +184,7 @@ Partial Public Class GartaNiaExplorer
                     permToCheck = [Function].ADD_ADHOC_AGENDA_ITEM
                 Case Fundamentals.Enums.NodeType.AgendaAppendix
                     permToCheck = [Function].CREATE_AGENDAITEM
-                Case Fundamentals.Enums.NodeType.Meeting
+                Case Fundamentals.Enums.NodeType.AgendaMeeting
                     permToCheck = [Function].CREATE_MEETING
             End Select
 

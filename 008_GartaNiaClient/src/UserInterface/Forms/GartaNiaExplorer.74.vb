@@ -404,7 +404,7 @@ Partial Public Class GartaNiaExplorer
             If TypeOf Item Is Fundamentals.Model.HierachyItems.Taxonomy.Item Then
                 ' An item still referenced in the dependency cache cannot be deleted, whatever the
                 ' permission.
-                bInUse = GartaNia.Functions.DependencyCache.InUse(My.MyApplication.Provider, NodeType.JournalTree, GartaNia.Client.Common.MyApplication.DependenceList, Item.Id, "")
+                bInUse = GartaNia.Functions.DependencyCache.InUse(My.MyApplication.Provider, NodeType.TaxonomyItem, GartaNia.Client.Common.MyApplication.DependenceList, Item.Id, "")
                 Me.JournalRibbonTabItem.Checked = True
             ElseIf TypeOf Item Is Fundamentals.Model.HierachyItems.Organization.OrganizationItem Then
                 Me.ActivateOrgTab()
@@ -447,7 +447,7 @@ Partial Public Class GartaNiaExplorer
             ' When the tree has focus and holds a real node, the states below replace those set
             ' from the grid item. Virtual nodes keep the earlier states.
             If Not TypeOf (node.Tag) Is Nodes.VirtualNode AndAlso JournalTree.Focused Then
-                Dim bInUse As Boolean = GartaNia.Functions.DependencyCache.InUse(My.MyApplication.Provider, NodeType.JournalTree, GartaNia.Client.Common.MyApplication.DependenceList, CType(node.Tag, Nodes.NodeBase).Id, "")
+                Dim bInUse As Boolean = GartaNia.Functions.DependencyCache.InUse(My.MyApplication.Provider, NodeType.TaxonomyItem, GartaNia.Client.Common.MyApplication.DependenceList, CType(node.Tag, Nodes.NodeBase).Id, "")
                 ' Deletion needs a node that is unused and has a parent, so root nodes are never
                 ' deletable here.
                 If Not bInUse AndAlso CType(node.Tag, Nodes.NodeBase).Parent > 0 Then
