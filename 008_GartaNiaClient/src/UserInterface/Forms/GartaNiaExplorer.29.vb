@@ -303,6 +303,7 @@ Namespace UserInterface.Forms
                 ' unreachable.
                 If (abType = UI.GartaniaTreeView.ContactTypeTreeView.CurrentTypeNode.PersonContactItems OrElse
                     abType = UI.GartaniaTreeView.ContactTypeTreeView.CurrentTypeNode.Groups OrElse
+                    abType = UI.GartaniaTreeView.ContactTypeTreeView.CurrentTypeNode.LocalGroup OrElse
                     abType = UI.GartaniaTreeView.ContactTypeTreeView.CurrentTypeNode.CompanyContactItems OrElse
                     abType = UI.GartaniaTreeView.ContactTypeTreeView.CurrentTypeNode.PersonContacts) AndAlso
                     Not ContactTree Is Nothing AndAlso ContactTree.Focused Then

@@ -782,7 +782,7 @@ Partial Public Class GartaNiaExplorer
         Select Case cureentTypeND
 
             ' Both the all-lists and the class-level node count as mailing list items.
-            Case CurrentTypeNode.ALLLetterMailingList, CurrentTypeNode.ClassLetterMailingList
+            Case CurrentTypeNode.ALLLetterMailingList, CurrentTypeNode.ClassLetterMailingList, CurrentTypeNode.LetterMailingLists, CurrentTypeNode.LetterMailingList
                 treeItemType = TreeItemType.LetterMailing
                 Exit Select
             ' All user, organisation and changer or proceeder views count as User items.
@@ -790,7 +790,7 @@ Partial Public Class GartaNiaExplorer
                     CurrentTypeNode.Roles, CurrentTypeNode.Projects, CurrentTypeNode.ShowChangers, CurrentTypeNode.EmployeeTreeShowChangers, _
                     CurrentTypeNode.ShowProceeders, CurrentTypeNode.EmployeeTreeShowProceeders, _
                     CurrentTypeNode.ProjectShowChangers, CurrentTypeNode.ProjectShowProceeders, CurrentTypeNode.Company, CurrentTypeNode.Jobs, _
-                    CurrentTypeNode.Departments
+                    CurrentTypeNode.Departments, CurrentTypeNode.AllUsers, CurrentTypeNode.Groups, CurrentTypeNode.Users, CurrentTypeNode.LocalGroup, CurrentTypeNode.ADGroup, CurrentTypeNode.EntraIdGroup
                 treeItemType = TreeItemType.User
                 Exit Select
             Case CurrentTypeNode.ALLSearchCriteria, CurrentTypeNode.ClassSearchCriteria
