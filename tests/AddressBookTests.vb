@@ -70,16 +70,10 @@ Public Class AddressBookTests
     ''' <summary>A group attached under a local group and detached again, shown, and deleted from the ribbon.</summary>
     <Fact>
     Public Sub AddressBook_AttachesDetachesAndDeletesAGroup()
-        ' The address book editor may create and delete groups in this test's own copy of the data.
         Dim data = ServerStandIn.CopyData()
-        Dim document = XDocument.Load(data)
-        document.Root.Element("records").Elements("OrganizationalRole").Single(Function(r) CStr(r.Attribute("roleId")) = "3").Element("functions").Add(
-            New XElement("OrganizationalFunction", New XAttribute("functionId", CInt(Fundamentals.Enums.Function.AB_Group_Create))),
-            New XElement("OrganizationalFunction", New XAttribute("functionId", CInt(Fundamentals.Enums.Function.AB_Group_Delete))))
-        document.Save(data)
         Dim output = Run("AddressBookGroupTree", data)
         Assert.Contains("groups offered: Domain Users, Archive" & vbLf, output)
-        Assert.Contains("under Reception: Archive" & vbLf, output)
+        Assert.Contains("children of Reception: Archive" & vbLf, output)
         Assert.Contains("groups of LocalGroup: Reception, Archive" & vbLf, output)
         Assert.Contains("group properties: @General_Group: Reception  Demo User", output)
         Assert.Contains("delete enabled: True" & vbLf, output)
@@ -187,6 +181,7 @@ Public Class AddressBookTests
 
     ''' <summary>Runs the job in the client against a stand-in on data; what the client printed.</summary>
     Private Shared Function Run(job As String, data As String) As String
+        GiveDemoTheTabs(data)
         Dim port = ServerStandIn.FreePort()
         Dim server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("AddressBookTests.server.log"))
         Try
@@ -208,18 +203,21 @@ Public Module AddressBookListTry
         AddressBookTry.Open(explorer)
         AddressBookTry.SelectContactType(explorer, "Customers")
         AddressBookTry.PrintRows(explorer, "contacts of Customers")
-        ' The column views of the list; the one chosen is the user's view of the list.
-        Dim views = AddressBookTry.OnUi(explorer, Function() AddressBookTry.Grid(explorer).ABColumnViewButtonItem.SubItems.Cast(Of DevComponents.DotNetBar.BaseItem)().ToList())
+        ' The column views of the list (the view button's menu); the one chosen is the user's view of the list.
+        Dim viewButton = AddressBookTry.OnUi(explorer, Function() AddressBookTry.Grid(explorer).ABColumnViewButtonItem)
+        UserInput.Press(viewButton)
+        Dim views = AddressBookTry.OnUi(explorer, Function() viewButton.SubItems.Cast(Of DevComponents.DotNetBar.BaseItem)().ToList())
         Console.WriteLine("column views: " & String.Join(", ", views.Select(Function(v) v.Text)))
-        AddressBookTry.OnUi(explorer, Sub() views.First(Function(v) v.Text = "Contact details").RaiseClick())
-        Console.WriteLine("column view: " & AddressBookTry.OnUi(explorer, Function() AddressBookTry.Grid(explorer).ABColumnViewButtonItem.Text))
+        UserInput.Press(views.First(Function(v) v.Text = "Contact details"))
+        Threading.Thread.Sleep(1000)
+        Console.WriteLine("column view: " & AddressBookTry.OnUi(explorer, Function() viewButton.Text))
         AddressBookTry.ShowView(explorer, "ShowCompanyButtonItem")
         AddressBookTry.PrintRows(explorer, "company view")
         AddressBookTry.ShowView(explorer, "ShowPersonButtonItem")
         AddressBookTry.PrintRows(explorer, "person view")
         AddressBookTry.SelectRoot(explorer, "AllUsers")
         AddressBookTry.PrintRows(explorer, "users and groups")
-        Dim reception = AddressBookTry.SelectGroup(explorer, "LocalGroup", "Reception")
+        AddressBookTry.SelectGroup(explorer, "LocalGroup", "Reception")
         AddressBookTry.PrintRows(explorer, "members of Reception")
     End Sub
 End Module
@@ -233,19 +231,19 @@ Public Module AddressBookCreateTry
         AddressBookTry.Open(explorer)
         AddressBookTry.SelectContactType(explorer, "Customers")
         Dim window = AddressBookTry.OpenWindow(explorer, "ABCreateCompanyButtonItem")
-        AddressBookTry.Save(explorer, window)
+        AddressBookTry.Save(window)
         Console.WriteLine("company without a name: " & AddressBookTry.OnUi(explorer, Function() AddressBookTry.FieldError(window, "_NameBox")))
-        AddressBookTry.Fill(explorer, window, "_NameBox", "Nordlys Energi A/S", "_CvrBox", "12341234")
-        AddressBookTry.SaveAndWaitClosed(explorer, window)
+        AddressBookTry.Fill(window, "_NameBox", "Nordlys Energi A/S", "_CvrBox", "12341234")
+        AddressBookTry.SaveAndWaitClosed(window)
         window = AddressBookTry.OpenWindow(explorer, "ABCreatePersonButtonItem")
-        AddressBookTry.Fill(explorer, window, "_FirstNameBox", "Carl", "_LastNameBox", "Dahl")
-        AddressBookTry.SaveAndWaitClosed(explorer, window)
+        AddressBookTry.Fill(window, "_FirstNameBox", "Carl", "_LastNameBox", "Dahl")
+        AddressBookTry.SaveAndWaitClosed(window)
         AddressBookTry.PrintRows(explorer, "after create")
         AddressBookTry.SelectRow(explorer, "Havn Shipping A/S")
         window = AddressBookTry.OpenWindow(explorer, "ABPropertiesButtonItem")
         Console.WriteLine("edit window of: " & AddressBookTry.OnUi(explorer, Function() window.Text))
-        AddressBookTry.Fill(explorer, window, "_NameBox", "Havn Shipping & Logistics A/S")
-        AddressBookTry.SaveAndWaitClosed(explorer, window)
+        AddressBookTry.Fill(window, "_NameBox", "Havn Shipping & Logistics A/S")
+        AddressBookTry.SaveAndWaitClosed(window)
         AddressBookTry.PrintRows(explorer, "after edit")
     End Sub
 End Module
@@ -260,13 +258,14 @@ Public Module AddressBookCvrTry
         AddressBookTry.Open(explorer)
         AddressBookTry.SelectContactType(explorer, "Customers")
         Dim dialog = AddressBookTry.OpenWindow(explorer, "ABCreateCompanyFromCVRButtonItem", "CVRCompanyPickerDialog")
-        AddressBookTry.Fill(explorer, dialog, "_CvrBox", "99999999")
-        dialog.BeginInvoke(New MethodInvoker(Sub() CType(AddressBookTry.Field(dialog, "_SearchButton"), Button).PerformClick()))
-        Console.WriteLine("unknown number: " & AddressBookTry.CloseMessage(explorer))
-        AddressBookTry.Fill(explorer, dialog, "_CvrBox", "11223344")
-        AddressBookTry.OnUi(explorer, Sub() CType(AddressBookTry.Field(dialog, "_SearchButton"), Button).PerformClick())
+        AddressBookTry.Fill(dialog, "_CvrBox", "99999999")
+        UserInput.Press(AddressBookTry.Field(dialog, "_SearchButton"))
+        Console.WriteLine("unknown number: " & AnswerMessage())
+        AddressBookTry.Fill(dialog, "_CvrBox", "11223344")
+        UserInput.Press(AddressBookTry.Field(dialog, "_SearchButton"))
+        Threading.Thread.Sleep(3000)
         Console.WriteLine("register: " & AddressBookTry.OnUi(explorer, Function() String.Join(" | ", CType(AddressBookTry.Field(dialog, "_FoundList"), ListBox).Items.Cast(Of Object)())))
-        AddressBookTry.OnUi(explorer, Sub() CType(AddressBookTry.Field(dialog, "_OkButton"), Button).PerformClick())
+        UserInput.Press(AddressBookTry.Field(dialog, "_OkButton"))
         AddressBookTry.WaitClosed(dialog)
         AddressBookTry.PrintRows(explorer, "after import")
     End Sub
@@ -285,8 +284,8 @@ Public Module AddressBookContactsTry
         AddressBookTry.PrintRows(explorer, "after delete")
         AddressBookTry.SelectRow(explorer, "Havn Shipping A/S")
         ' The card is written to the temp folder, then opened; no program opens .vcf files here (the client's message).
-        explorer.BeginInvoke(New MethodInvoker(Sub() CType(AddressBookTry.Member(explorer, "OpenVCardButtonItem"), DevComponents.DotNetBar.ButtonItem).RaiseClick()))
-        AddressBookTry.CloseMessage(explorer)
+        AddressBookTry.Click(explorer, "OpenVCardButtonItem")
+        AnswerMessage()
         Console.WriteLine("vCard: " & String.Join(" ", File.ReadAllLines(Path.Combine(Path.GetTempPath(), "Havn Shipping A_S.vcf"))))
     End Sub
 End Module
@@ -297,19 +296,19 @@ Public Module AddressBookGroupsTry
         AddressBookTry.Open(explorer)
         AddressBookTry.SelectRoot(explorer, "LocalGroup")
         AddressBookTry.AskName(explorer, "ABCreateGroupButtonItem", "Reception")
-        Console.WriteLine("group name in use: " & AddressBookTry.CloseMessage(explorer))
+        Console.WriteLine("group name in use: " & AnswerMessage())
         AddressBookTry.AskName(explorer, "ABCreateGroupButtonItem", "Archive")
         AddressBookTry.SelectGroup(explorer, "LocalGroup", "Archive")
-        AddressBookTry.OnUi(explorer, Sub() AddressBookTry.Tree(explorer).Focus())
         AddressBookTry.Pick(explorer, AddressBookTry.OpenWindow(explorer, "ABAddUserToGroupButtonItem", "ContactPickerDialog"), "Second User", "users offered")
         AddressBookTry.PrintRows(explorer, "members of Archive")
+        ' A member selected in the list is removed from the group with the Delete button.
         AddressBookTry.SelectRow(explorer, "Second User")
-        AddressBookTry.CallExplorer(explorer, "RemoveUserFromGroup")
+        AddressBookTry.Click(explorer, "ABDeleteButtonItem")
         AddressBookTry.PrintRows(explorer, "after remove")
         AddressBookTry.SelectGroup(explorer, "LocalGroup", "Reception")
         AddressBookTry.SelectRow(explorer, "Demo User")
-        explorer.BeginInvoke(New MethodInvoker(Sub() CType(AddressBookTry.Member(explorer, "ABUserOpenVCardButtonItem"), DevComponents.DotNetBar.ButtonItem).RaiseClick()))
-        AddressBookTry.CloseMessage(explorer)
+        AddressBookTry.Click(explorer, "ABUserOpenVCardButtonItem")
+        AnswerMessage()
         Console.WriteLine("user vCard: " & String.Join(" ", File.ReadAllLines(Path.Combine(Path.GetTempPath(), "Demo User.vcf"))))
     End Sub
 End Module
@@ -321,25 +320,17 @@ Public Module AddressBookGroupTreeTry
         AddressBookTry.SelectRoot(explorer, "LocalGroup")
         AddressBookTry.AskName(explorer, "ABCreateGroupButtonItem", "Archive")
         Dim reception = AddressBookTry.SelectGroup(explorer, "LocalGroup", "Reception")
-        AddressBookTry.OnUi(explorer, Sub() AddressBookTry.Tree(explorer).Focus())
         AddressBookTry.Pick(explorer, AddressBookTry.OpenWindow(explorer, "ABAttachGroupButtonItem", "ContactPickerDialog"), "Archive", "groups offered")
         reception = AddressBookTry.SelectGroup(explorer, "LocalGroup", "Reception")
-        AddressBookTry.OnUi(explorer, Sub()
-                                          reception.Expand()
-                                          Console.WriteLine("under Reception: " & String.Join(", ", reception.Nodes.Cast(Of DevComponents.AdvTree.Node)().Select(Function(n) n.Text)))
-                                          AddressBookTry.Tree(explorer).SelectedNode = reception.Nodes.Cast(Of DevComponents.AdvTree.Node)().First(Function(n) n.Text = "Archive")
-                                          AddressBookTry.Tree(explorer).Focus()
-                                      End Sub)
+        Dim archive = OpenChild(reception, "Archive")
         AddressBookTry.Click(explorer, "ABDetachGroupButtonItem")
         AddressBookTry.SelectGroup(explorer, "LocalGroup", "Reception")
-        AddressBookTry.OnUi(explorer, Sub() AddressBookTry.Tree(explorer).Focus())
-        explorer.BeginInvoke(New MethodInvoker(Sub() CType(AddressBookTry.Member(explorer, "ABPropertiesButtonItem"), DevComponents.DotNetBar.ButtonItem).RaiseClick()))
-        Console.WriteLine("group properties: " & AddressBookTry.CloseMessage(explorer).Replace(vbCrLf, " ").Replace(vbLf, " "))
+        AddressBookTry.Click(explorer, "ABPropertiesButtonItem")
+        Console.WriteLine("group properties: " & AnswerMessage().Replace(vbCrLf, " ").Replace(vbLf, " "))
         AddressBookTry.SelectGroup(explorer, "LocalGroup", "Archive")
-        AddressBookTry.OnUi(explorer, Sub() AddressBookTry.Tree(explorer).Focus())
         Console.WriteLine("delete enabled: " & AddressBookTry.OnUi(explorer, Function() CType(AddressBookTry.Member(explorer, "ABDeleteButtonItem"), DevComponents.DotNetBar.ButtonItem).Enabled))
         AddressBookTry.Click(explorer, "ABDeleteButtonItem")
-        AddressBookTry.OnUi(explorer, Sub() Console.WriteLine("after group delete: " & String.Join(", ", AddressBookTry.Tree(explorer).Nodes.Cast(Of DevComponents.AdvTree.Node)().First(Function(n) AddressBookTry.Tree(explorer).GetTypeNode(n).ToString() = "LocalGroup").Nodes.Cast(Of DevComponents.AdvTree.Node)().Select(Function(n) n.Text))))
+        AddressBookTry.OnUi(explorer, Sub() Console.WriteLine("after group delete: " & String.Join(", ", AddressBookTry.Tree(explorer).GetLocalGroupRootNode().Nodes.Cast(Of DevComponents.AdvTree.Node)().Select(Function(n) n.Text))))
     End Sub
 End Module
 
@@ -360,34 +351,25 @@ Public Module AddressBookMailingListsTry
         AddressBookTry.Open(explorer)
         AddressBookTry.SelectRoot(explorer, "LetterMailingLists")
         AddressBookTry.AskName(explorer, "AB_NewLetterMailingListButtonItem", "Christmas cards")
-        Console.WriteLine("list name in use: " & AddressBookTry.CloseMessage(explorer))
+        Console.WriteLine("list name in use: " & AnswerMessage())
         AddressBookTry.AskName(explorer, "AB_NewLetterMailingListButtonItem", "Newsletter")
         AddressBookTry.SelectChild(explorer, "LetterMailingLists", "Christmas cards", "letter mailing lists")
         AddressBookTry.PrintRows(explorer, "entries of Christmas cards")
+        ' The entry selected in the list is deleted with the Delete button.
         AddressBookTry.SelectRow(explorer, "Havn Shipping A/S")
-        AddressBookTry.CallExplorer(explorer, "DeleteLetterMailingListEntry")
+        AddressBookTry.Click(explorer, "ABDeleteButtonItem")
         AddressBookTry.PrintRows(explorer, "after entry delete")
         AddressBookTry.SelectChild(explorer, "LetterMailingLists", "Newsletter", "letter mailing lists")
-        AddressBookTry.OnUi(explorer, Sub() AddressBookTry.Tree(explorer).Focus())
         AddressBookTry.Click(explorer, "ABDeleteButtonItem")
         Console.WriteLine("after list delete: " & AddressBookTry.OnUi(explorer, Function() String.Join(", ", AddressBookTry.Tree(explorer).GetLetterMailingListRootNode().Nodes.Cast(Of DevComponents.AdvTree.Node)().Select(Function(n) n.Text))))
     End Sub
 End Module
 
-''' <summary>What the address book jobs share: the tab opened, its tree, its grid.</summary>
+''' <summary>What the address book jobs share: the tab opened, its tree, its grid, its windows; each press through UserInput.</summary>
 Public NotInheritable Class AddressBookTry
-    Private Shared ReadOnly Flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
 
     Public Shared Function Member(target As Object, name As String) As Object
-        Dim type = target.GetType()
-        While type IsNot Nothing
-            Dim p = type.GetProperty(name, Flags Or Reflection.BindingFlags.DeclaredOnly)
-            If p IsNot Nothing Then Return p.GetValue(target)
-            Dim f = type.GetField(name, Flags Or Reflection.BindingFlags.DeclaredOnly)
-            If f IsNot Nothing Then Return f.GetValue(target)
-            type = type.BaseType
-        End While
-        Throw New MissingMemberException(target.GetType().Name, name)
+        Return ExplorerTry.Member(target, name)
     End Function
 
     Public Shared Sub OnUi(explorer As Form, work As Action)
@@ -408,22 +390,23 @@ Public NotInheritable Class AddressBookTry
 
     ''' <summary>Clicks the navigation pane's address book button; prints the roots of its tree.</summary>
     Public Shared Sub Open(explorer As Form)
-        OnUi(explorer, Sub() CType(Member(explorer, "AddressBookButtonItem"), DevComponents.DotNetBar.ButtonItem).RaiseClick())
-        Threading.Thread.Sleep(1000)
+        UserInput.Press(CType(Member(explorer, "AddressBookButtonItem"), DevComponents.DotNetBar.BaseItem))
+        Threading.Thread.Sleep(2000)
         Console.WriteLine("address book roots: " & OnUi(explorer, Function() Tree(explorer).Nodes.Count))
     End Sub
 
-    ''' <summary>Selects the root of the kind (a CurrentTypeNode name) in the tree.</summary>
-    Public Shared Function SelectRoot(explorer As Form, kind As String) As DevComponents.AdvTree.Node
-        Return OnUi(explorer, Function()
-                                  Dim t = Tree(explorer)
-                                  Dim root = t.Nodes.Cast(Of DevComponents.AdvTree.Node)().First(Function(n) t.GetTypeNode(n).ToString() = kind)
-                                  t.SelectedNode = root
-                                  Return root
-                              End Function)
+    Private Shared Function Root(explorer As Form, kind As String) As DevComponents.AdvTree.Node
+        Return OnUi(explorer, Function() Tree(explorer).Nodes.Cast(Of DevComponents.AdvTree.Node)().First(Function(n) Tree(explorer).GetTypeNode(n).ToString() = kind))
     End Function
 
-    ''' <summary>Expands the address book root, prints its contact lists and selects the named one.</summary>
+    ''' <summary>Clicks the root of the kind (a CurrentTypeNode name) in the tree.</summary>
+    Public Shared Function SelectRoot(explorer As Form, kind As String) As DevComponents.AdvTree.Node
+        Dim node = Root(explorer, kind)
+        ClickNode(node)
+        Return node
+    End Function
+
+    ''' <summary>Expands the address book root, prints its contact lists and clicks the named one.</summary>
     Public Shared Function SelectContactType(explorer As Form, name As String) As DevComponents.AdvTree.Node
         Return SelectChild(explorer, "GartaNiaAddressBook", name, "contact types")
     End Function
@@ -432,21 +415,19 @@ Public NotInheritable Class AddressBookTry
         Return SelectChild(explorer, rootKind, name, "groups of " & rootKind)
     End Function
 
+    ''' <summary>Expands the root of the kind, prints its children under title and clicks the named one.</summary>
     Public Shared Function SelectChild(explorer As Form, rootKind As String, name As String, title As String) As DevComponents.AdvTree.Node
-        Return OnUi(explorer, Function()
-                                  Dim t = Tree(explorer)
-                                  Dim root = t.Nodes.Cast(Of DevComponents.AdvTree.Node)().First(Function(n) t.GetTypeNode(n).ToString() = rootKind)
-                                  root.Expand()
-                                  Console.WriteLine("{0}: {1}", title, String.Join(", ", root.Nodes.Cast(Of DevComponents.AdvTree.Node)().Select(Function(n) n.Text)))
-                                  Dim child = root.Nodes.Cast(Of DevComponents.AdvTree.Node)().First(Function(n) n.Text = name)
-                                  t.SelectedNode = child
-                                  Return child
-                              End Function)
+        Dim children = ExpandNode(Root(explorer, rootKind))
+        Console.WriteLine("{0}: {1}", title, String.Join(", ", OnUi(explorer, Function() children.Select(Function(n) n.Text).ToList())))
+        Dim child = OnUi(explorer, Function() children.First(Function(n) n.Text = name))
+        ClickNode(child)
+        Return child
     End Function
 
     ''' <summary>Clicks one of the explorer's view buttons (companies or persons).</summary>
     Public Shared Sub ShowView(explorer As Form, button As String)
-        OnUi(explorer, Sub() CType(Member(Grid(explorer), button), DevComponents.DotNetBar.ButtonItem).RaiseClick())
+        UserInput.Press(CType(Member(Grid(explorer), button), DevComponents.DotNetBar.BaseItem))
+        Threading.Thread.Sleep(1000)
     End Sub
 
     ''' <summary>The rows of the explorer's grid, as it shows them.</summary>
@@ -466,54 +447,40 @@ Public NotInheritable Class AddressBookTry
 
     ''' <summary>Clicks the main window's ribbon button.</summary>
     Public Shared Sub Click(explorer As Form, button As String)
-        OnUi(explorer, Sub() CType(Member(explorer, button), DevComponents.DotNetBar.ButtonItem).RaiseClick())
-        Threading.Thread.Sleep(500)
+        UserInput.Press(CType(Member(explorer, button), DevComponents.DotNetBar.BaseItem))
+        Threading.Thread.Sleep(1500)
     End Sub
 
-    ''' <summary>Runs one of the main window's own address book commands (one no ribbon button of this tree starts).</summary>
-    Public Shared Sub CallExplorer(explorer As Form, command As String)
-        OnUi(explorer, Sub() explorer.GetType().GetMethod(command, Flags, Nothing, Type.EmptyTypes, Nothing).Invoke(explorer, Nothing))
-        Threading.Thread.Sleep(500)
-    End Sub
-
-    ''' <summary>Prints what the picker offers, picks the named one and clicks OK.</summary>
+    ''' <summary>Prints what the picker offers, clicks the named one and OK.</summary>
     Public Shared Sub Pick(explorer As Form, picker As Form, name As String, title As String)
-        OnUi(explorer, Sub()
-                           Dim list = CType(Member(picker, "_List"), ListBox)
-                           Dim names = list.Items.Cast(Of Object)().Select(Function(i) CStr(CallByName(i, "DisplayName", CallType.Get))).ToList()
-                           Console.WriteLine("{0}: {1}", title, String.Join(", ", names))
-                           list.SelectedIndex = names.IndexOf(name)
-                           CType(Member(picker, "_OkButton"), Button).PerformClick()
-                       End Sub)
+        Dim list = CType(Member(picker, "_List"), ListBox)
+        Dim names = OnUi(explorer, Function() list.Items.Cast(Of Object)().Select(Function(i) CStr(CallByName(i, "DisplayName", CallType.Get))).ToList())
+        Console.WriteLine("{0}: {1}", title, String.Join(", ", names))
+        Dim row = OnUi(explorer, Function() list.GetItemRectangle(names.IndexOf(name)))
+        UserInput.ClickAt(list, New Drawing.Point(row.X + 20, row.Y + row.Height \ 2))
+        UserInput.Press(CType(Member(picker, "_OkButton"), Button))
         WaitClosed(picker)
     End Sub
 
     ''' <summary>Clicks the ribbon button that asks for a name, types it and clicks OK.</summary>
     Public Shared Sub AskName(explorer As Form, button As String, name As String)
         Dim dialog = OpenWindow(explorer, button, "NameDialog")
-        Fill(explorer, dialog, "_NameBox", name)
-        OnUi(explorer, Sub() CType(Member(dialog, "_OkButton"), Button).PerformClick())
+        Fill(dialog, "_NameBox", name)
+        UserInput.Press(CType(Member(dialog, "_OkButton"), Button))
         WaitClosed(dialog)
     End Sub
 
-    ''' <summary>Selects the grid's row of that name (the only selected row).</summary>
+    ''' <summary>Clicks the grid's row of that name.</summary>
     Public Shared Sub SelectRow(explorer As Form, name As String)
-        OnUi(explorer, Sub()
-                           ' As a click on the row: the grid takes the focus, then the row is selected.
-                           Dim view = Grid(explorer).ItemsGridView
-                           Dim index = Rows(explorer).FindIndex(Function(r) RowName(r) = name)
-                           view.Focus()
-                           view.ClearSelection()
-                           view.CurrentCell = view.Rows(index).Cells(0)
-                           view.Rows(index).Selected = True
-                       End Sub)
-        Threading.Thread.Sleep(500)
+        ClickRow(Grid(explorer).ItemsGridView, Rows(explorer).FindIndex(Function(r) RowName(r) = name))
     End Sub
 
     ''' <summary>Clicks the ribbon button (its click opens a modal window) and returns the window opened.</summary>
     Public Shared Function OpenWindow(explorer As Form, button As String, Optional windowType As String = "DocumentBaseHost") As Form
-        explorer.BeginInvoke(New MethodInvoker(Sub() CType(Member(explorer, button), DevComponents.DotNetBar.ButtonItem).RaiseClick()))
-        Return ExplorerTry.WaitForForm(windowType)
+        UserInput.Press(CType(Member(explorer, button), DevComponents.DotNetBar.BaseItem))
+        Dim window = ExplorerTry.WaitForForm(windowType)
+        Threading.Thread.Sleep(1000)
+        Return window
     End Function
 
     ''' <summary>The control of a field of the window's contents (a contact window's inner control, or the window).</summary>
@@ -523,12 +490,10 @@ Public NotInheritable Class AddressBookTry
     End Function
 
     ''' <summary>Types the values into the named fields (name, value, name, value ...).</summary>
-    Public Shared Sub Fill(explorer As Form, window As Form, ParamArray namesAndValues As String())
-        OnUi(explorer, Sub()
-                           For i = 0 To namesAndValues.Length - 1 Step 2
-                               Field(window, namesAndValues(i)).Text = namesAndValues(i + 1)
-                           Next
-                       End Sub)
+    Public Shared Sub Fill(window As Form, ParamArray namesAndValues As String())
+        For i = 0 To namesAndValues.Length - 1 Step 2
+            UserInput.TypeInto(Field(window, namesAndValues(i)), namesAndValues(i + 1))
+        Next
     End Sub
 
     ''' <summary>The error the window's error provider shows at the field.</summary>
@@ -537,30 +502,21 @@ Public NotInheritable Class AddressBookTry
         Return CType(Member(inner, "DocumentBaseErrorProvider"), ErrorProvider).GetError(Field(window, name))
     End Function
 
-    Public Shared Sub Save(explorer As Form, window As Form)
-        OnUi(explorer, Sub() CType(Field(window, "_SaveButton"), Button).PerformClick())
+    Public Shared Sub Save(window As Form)
+        UserInput.Press(Field(window, "_SaveButton"))
+        Threading.Thread.Sleep(1000)
     End Sub
 
-    Public Shared Sub SaveAndWaitClosed(explorer As Form, window As Form)
-        Save(explorer, window)
+    Public Shared Sub SaveAndWaitClosed(window As Form)
+        Save(window)
         WaitClosed(window)
     End Sub
-
-    ''' <summary>Waits for the message box a job shows, closes it and returns its title and text.</summary>
-    Public Shared Function CloseMessage(explorer As Form) As String
-        Dim box = ExplorerTry.WaitForForm("MessageBoxForm")
-        Return OnUi(explorer, Function()
-                                  Dim text = box.Text & ": " & CStr(Member(box, "msgbox_text"))
-                                  box.Close()
-                                  Return text
-                              End Function)
-    End Function
 
     Public Shared Sub WaitClosed(window As Form)
         For i = 1 To 100
             If window.IsDisposed OrElse Not window.Visible Then Exit For
             Threading.Thread.Sleep(200)
         Next
-        Threading.Thread.Sleep(500)
+        Threading.Thread.Sleep(1000)
     End Sub
 End Class

@@ -41,8 +41,9 @@ Namespace UserInterface.Forms
             CancelButton = _CloseButton
             Controls.Add(Grid)
             Controls.Add(ButtonPanel)
-            ' The windows are opened modeless (GartaNiaExplorer.OpenForm), where a DialogResult closes nothing.
-            AddHandler _CloseButton.Click, Sub(sender As Object, e As EventArgs) Close()
+            ' The windows are opened modeless (GartaNiaExplorer.OpenForm), where a DialogResult closes nothing; a list
+            ' shown in a tab of the set-up window closes that window.
+            AddHandler _CloseButton.Click, Sub(sender As Object, e As EventArgs) CType(TopLevelControl, Form).Close()
             AddHandler _RefreshButton.Click, Sub(sender As Object, e As EventArgs) LoadRecords()
             AddHandler Grid.CellValueChanged, AddressOf Grid_CellValueChanged
             AddHandler Grid.DataError, AddressOf Grid_DataError

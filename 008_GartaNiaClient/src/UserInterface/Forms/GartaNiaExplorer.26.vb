@@ -126,7 +126,7 @@ Namespace UserInterface.Forms
                             If ShowProperties Then
                                 ShowUserProperties()
                             End If
-                        Case ContactTypeTreeView.CurrentTypeNode.LetterMailingList
+                        Case ContactTypeTreeView.CurrentTypeNode.LetterMailingLists
                             If ShowProperties Then
                                 EditLetterMailingList()
                             ElseIf DeleteIsClicked Then
@@ -134,7 +134,7 @@ Namespace UserInterface.Forms
                             End If
                         ' Tree focus decides between the whole list and the selected entry:
                         ' focused means the list, otherwise the entry in the grid.
-                        Case ContactTypeTreeView.CurrentTypeNode.LetterMailingListEntry
+                        Case ContactTypeTreeView.CurrentTypeNode.LetterMailingList
                             If ShowProperties AndAlso ContactTree IsNot Nothing AndAlso ContactTree.Focused Then
                                 EditLetterMailingList()
                             ElseIf DeleteIsClicked Then
