@@ -52,7 +52,7 @@ Public Class AdministrationTests
         Dim data As XDocument = Nothing
         Dim output = RunJob("Settings", data)
         Assert.Contains("CVR_User_Name: (empty)", output)
-        Assert.Contains("CVR_User_Name after reopening: registry-user", output)
+        Assert.Contains("CVR_User_Name after saving: registry-user", output)
         Dim stored = data.Root.Element("settings").Elements("Value").Single(Function(v) CStr(v.Attribute("setting")) = "704")
         Assert.Equal("registry-user", CStr(stored.Attribute("value")))
     End Sub
@@ -93,6 +93,23 @@ Public Class AdministrationTests
         Assert.Contains(Records(data, "WebHook"), Function(r) CStr(r.Attribute("url")) = "http://127.0.0.1/hooks/new-document")
         Assert.Contains(Records(data, "CaseArchiveMapping"), Function(r) CStr(r.Attribute("name")) = "Old cases")
         Assert.Contains(Records(data, "SearchCriteria"), Function(r) CStr(r.Attribute("name")) = "Contracts of this year")
+    End Sub
+
+    <Fact>
+    Public Sub ListWindows_CloseWithTheirCloseButton()
+        Dim data As XDocument = Nothing
+        Dim output = RunJob("CloseButton", data)
+        Assert.Contains("log window open after Close: False", output)
+        Assert.Contains("set-up window open after Close: False", output)
+    End Sub
+
+    ''' <summary>The client's log-out ends demo's session: the stand-in no longer counts it among the licence's signed-in users.</summary>
+    <Fact>
+    Public Sub LogOut_EndsTheSessionTheLicenceCounts()
+        Dim data As XDocument = Nothing
+        Dim output = RunJob("LogOut", data)
+        Assert.Contains("others signed in before the log-out: 1" & vbLf, output)
+        Assert.Contains("others signed in after the log-out: 0" & vbLf, output)
     End Sub
 
     <Fact>
@@ -143,12 +160,18 @@ Public Module AdministrationTry
 
     Private ReadOnly Flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
 
-    ''' <summary>Clicks the administration panel's button (it opens a modal window: the click is posted).</summary>
+    ''' <summary>
+    ''' Clicks the administration panel's button; the panel lies on the administration tab of the start
+    ''' button's backstage (the GartaNia tab), which is opened first when it is not shown.
+    ''' </summary>
     Public Sub ClickPanelButton(explorer As Windows.Forms.Form, buttonName As String)
-        Dim panel As Object = explorer.GetType().GetProperty("AdministrationPanel", Flags).GetValue(explorer)
+        Dim panel = CType(explorer.GetType().GetProperty("AdministrationPanel", Flags).GetValue(explorer), Windows.Forms.Control)
         Dim button = CType(panel.GetType().GetProperty(buttonName, Flags).GetValue(panel), DevComponents.DotNetBar.ButtonItem)
-        If Not CBool(explorer.Invoke(New Func(Of Boolean)(Function() button.Visible))) Then Console.WriteLine("hidden: " & buttonName)
-        explorer.BeginInvoke(New Windows.Forms.MethodInvoker(Sub() button.RaiseClick()))
+        If Not OnUi(explorer, Function() panel.Visible) Then
+            UserInput.Press(CType(ExplorerTry.Member(explorer, "StartButton"), DevComponents.DotNetBar.BaseItem))
+            Threading.Thread.Sleep(1000)
+        End If
+        UserInput.Press(button)
     End Sub
 
     Public Function Grid(form As Windows.Forms.Form) As Windows.Forms.DataGridView
@@ -161,30 +184,37 @@ Public Module AdministrationTry
             Select(Function(r) String.Join(" ", columns.Select(Function(c) Convert.ToString(r.Cells(c).Value)))).ToArray()))
     End Function
 
-    ''' <summary>Types value into the named cell of the row, as the user does.</summary>
+    ''' <summary>
+    ''' Clicks the named cell of the row and types value into it (Return ends the edit); a check box cell
+    ''' is clicked when its value is not the one wanted.
+    ''' </summary>
     Public Sub SetCell(form As Windows.Forms.Form, row As Integer, column As String, value As Object)
-        OnUi(form, Sub()
-                       Dim cell = Grid(form).Rows(row).Cells(column)
-                       Grid(form).CurrentCell = cell
-                       cell.Value = value
-                   End Sub)
+        Dim grid = AdministrationTry.Grid(form)
+        Dim where = OnUi(form, Function()
+                                   Dim cell = grid.GetCellDisplayRectangle(grid.Columns(column).Index, row, True)
+                                   Return New Drawing.Point(cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2)
+                               End Function)
+        If TypeOf value Is Boolean Then
+            If OnUi(form, Function() Convert.ToBoolean(grid.Rows(row).Cells(column).Value)) <> CBool(value) Then UserInput.ClickAt(grid, where)
+            Return
+        End If
+        UserInput.ClickAt(grid, where)
+        UserInput.Type(CStr(value))
+        UserInput.Keys("Return")
     End Sub
 
-    ''' <summary>Clicks the form's button labelled text (posted: it may open a message box).</summary>
+    ''' <summary>Clicks the form's button labelled text.</summary>
     Public Sub ClickButton(form As Windows.Forms.Form, text As String)
-        Dim button = OnUi(form, Function() AllControls(form).OfType(Of Windows.Forms.Button)().First(Function(b) b.Text = text))
-        form.BeginInvoke(New Windows.Forms.MethodInvoker(Sub() button.PerformClick()))
+        PressButton(form, text)
     End Sub
 
     Public Function AllControls(control As Windows.Forms.Control) As IEnumerable(Of Windows.Forms.Control)
         Return control.Controls.Cast(Of Windows.Forms.Control)().SelectMany(Function(c) {c}.Concat(AllControls(c))).ToList()
     End Function
 
-    ''' <summary>Waits for a message box, prints its text ("message: ...") and closes it.</summary>
+    ''' <summary>Waits for a message box, prints its text ("message: ...") and presses its button.</summary>
     Public Sub PrintMessage()
-        Dim box = ExplorerTry.WaitForForm("MessageBoxForm")
-        Console.WriteLine("message: " & CStr(box.GetType().GetField("msgbox_text", Flags).GetValue(box)))
-        OnUi(box, Sub() box.Close())
+        Console.WriteLine("message: " & AnswerMessage().Split({": "}, 2, StringSplitOptions.None)(1))
     End Sub
 
     ''' <summary>
@@ -222,10 +252,10 @@ Public Module SetUpTry
         Console.WriteLine("users after save: " & Rows(users, "Account"))
 
         Dim tabs = CType(window.GetType().GetField("AdministrationTabControl", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public).GetValue(window), DevComponents.DotNetBar.TabControl)
-        OnUi(window, Sub() tabs.SelectedTab = tabs.Tabs.Cast(Of DevComponents.DotNetBar.TabItem)().First(Function(t) t.Name = "OrganizationalUnits"))
+        UserInput.Press(OnUi(window, Function() tabs.Tabs.Cast(Of DevComponents.DotNetBar.TabItem)().First(Function(t) t.Name = "OrganizationalUnits")))
         Dim units = ExplorerTry.WaitForForm("OrganizationalUnitsForm")
         Settle(units)
-        OnUi(units, Sub() Grid(units).CurrentCell = Grid(units).Rows(0).Cells("Name"))
+        ClickRow(Grid(units), 0)
         ClickButton(units, "@General_New")
         Settle(units)
         SetCell(units, 3, "Name", "Archive")
@@ -233,7 +263,7 @@ Public Module SetUpTry
         Settle(units)
         Console.WriteLine("units after save: " & Rows(units, "Name"))
 
-        OnUi(window, Sub() tabs.SelectedTab = tabs.Tabs.Cast(Of DevComponents.DotNetBar.TabItem)().First(Function(t) t.Name = "DocumentTypes"))
+        UserInput.Press(OnUi(window, Function() tabs.Tabs.Cast(Of DevComponents.DotNetBar.TabItem)().First(Function(t) t.Name = "DocumentTypes")))
         Dim types = ExplorerTry.WaitForForm("DocumentTypesForm")
         Settle(types)
         ClickButton(types, "@General_New")
@@ -275,12 +305,18 @@ Public Module SettingsTry
         Settle(form)
         Console.WriteLine("CVR_User_Name: " & If(SettingValue(form), "(empty)"))
         Dim grid = CType(form.GetType().GetField("_Grid", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(form), Windows.Forms.DataGridView)
-        OnUi(form, Sub() SettingRow(grid).Cells("Value").Value = "registry-user")
-        OnUi(form, Sub() form.Close())
-        ClickPanelButton(explorer, "SettingsButtonItem")
-        form = ExplorerTry.WaitForForm("SettingExplorer")
+        ' The value cell of the setting's row clicked (scrolled to), the value typed, Return ends the edit.
+        Dim where = OnUi(form, Function()
+                                   Dim row = SettingRow(grid)
+                                   grid.FirstDisplayedScrollingRowIndex = row.Index
+                                   Dim cell = grid.GetCellDisplayRectangle(grid.Columns("Value").Index, row.Index, True)
+                                   Return New Drawing.Point(cell.X + 20, cell.Y + cell.Height \ 2)
+                               End Function)
+        UserInput.ClickAt(grid, where)
+        UserInput.Type("registry-user")
+        UserInput.Keys("Return")
         Settle(form)
-        Console.WriteLine("CVR_User_Name after reopening: " & If(SettingValue(form), "(empty)"))
+        Console.WriteLine("CVR_User_Name after saving: " & If(SettingValue(form), "(empty)"))
     End Sub
 
     Private Function SettingRow(grid As Windows.Forms.DataGridView) As Windows.Forms.DataGridViewRow
@@ -315,7 +351,7 @@ Public Module MenusAndReportsTry
         Dim form = ExplorerTry.WaitForForm("MenuBuilder")
         Settle(form)
         Console.WriteLine("menus: " & Rows(form, "Title", "Type"))
-        OnUi(form, Sub() form.Close())
+        PressButton(form, "@General_Close")
 
         ClickPanelButton(explorer, "DocumentContextMenuEditorButtonItem")
         form = ExplorerTry.WaitForForm("ContextMenuEditor")
@@ -326,13 +362,13 @@ Public Module MenusAndReportsTry
         ClickButton(form, "@General_Save")
         Settle(form)
         Console.WriteLine("document context menus after save: " & Rows(form, "Title"))
-        OnUi(form, Sub() form.Close())
+        PressButton(form, "@General_Close")
 
         ClickPanelButton(explorer, "FileContextMenuEditorButtonItem")
         form = ExplorerTry.WaitForForm("ContextMenuEditor")
         Settle(form)
         Console.WriteLine("file context menus: " & Rows(form, "Title"))
-        OnUi(form, Sub() form.Close())
+        PressButton(form, "@General_Close")
 
         ClickPanelButton(explorer, "ReportCenterButtonItem")
         form = ExplorerTry.WaitForForm("ReportManager")
@@ -359,7 +395,7 @@ Public Module IntegrationsTry
         ClickButton(form, "@General_Save")
         Settle(form)
         Console.WriteLine("database connections after save: " & Rows(form, "Name", "Server"))
-        OnUi(form, Sub() form.Close())
+        PressButton(form, "@General_Close")
 
         ClickPanelButton(explorer, "APIManagerButtonItem")
         form = ExplorerTry.WaitForForm("APIManagerForm")
@@ -371,7 +407,7 @@ Public Module IntegrationsTry
         ClickButton(form, "@General_Save")
         Settle(form)
         Console.WriteLine("API applications after save: " & Rows(form, "Name", "IsActive"))
-        OnUi(form, Sub() form.Close())
+        PressButton(form, "@General_Close")
 
         ClickPanelButton(explorer, "WebhooksManagerButtonItem")
         form = ExplorerTry.WaitForForm("WebhooksManagerForm")
@@ -380,7 +416,7 @@ Public Module IntegrationsTry
         ClickButton(form, "@General_Save")
         Settle(form)
         Console.WriteLine("webhooks after save: " & Rows(form, "Name", "Url"))
-        OnUi(form, Sub() form.Close())
+        PressButton(form, "@General_Close")
 
         ClickPanelButton(explorer, "ArchivingButtonItem")
         form = ExplorerTry.WaitForForm("ArchivingManagerForm")
@@ -391,7 +427,7 @@ Public Module IntegrationsTry
         ClickButton(form, "@General_Save")
         Settle(form)
         Console.WriteLine("archive mappings after save: " & Rows(form, "Name"))
-        OnUi(form, Sub() form.Close())
+        PressButton(form, "@General_Close")
 
         ClickPanelButton(explorer, "SearchTemplateDesignerButtonItem")
         form = ExplorerTry.WaitForForm("SearchTemplateForm")
@@ -410,19 +446,19 @@ Public Module LogsAndUsersTry
         Dim form = ExplorerTry.WaitForForm("Log")
         Settle(form)
         Console.WriteLine("log: " & Rows(form, "PerformedBy_DisplayName", "ItemName"))
-        OnUi(form, Sub() form.Close())
+        PressButton(form, "@General_Close")
 
         ClickPanelButton(explorer, "SearchLogButtonItem")
         form = ExplorerTry.WaitForForm("SearchLog")
         Settle(form)
         Console.WriteLine("search log: " & Rows(form, "SearcherName", "Query", "NumberOfResults"))
-        OnUi(form, Sub() form.Close())
+        PressButton(form, "@General_Close")
 
         ClickPanelButton(explorer, "PermissionLogButtonItem")
         form = ExplorerTry.WaitForForm("PermissionLog")
         Settle(form)
         Console.WriteLine("permission log: " & Rows(form, "PerformedBy_DisplayName", "Name", "Role"))
-        OnUi(form, Sub() form.Close())
+        PressButton(form, "@General_Close")
 
         ClickPanelButton(explorer, "BlockedUsersButtonItem")
         form = ExplorerTry.WaitForForm("BlockedUsersForm")
@@ -432,17 +468,17 @@ Public Module LogsAndUsersTry
         ClickButton(form, "@General_Save")
         Settle(form)
         Console.WriteLine("blocked users after save: " & Rows(form, "Account"))
-        OnUi(form, Sub() form.Close())
+        PressButton(form, "@General_Close")
 
         ClickPanelButton(explorer, "ActiveMobileUsersButtonItem")
         form = ExplorerTry.WaitForForm("ActiveMobileUsers")
         Settle(form)
         Console.WriteLine("mobile devices: " & Rows(form, "UserName", "DeviceId"))
-        OnUi(form, Sub() Grid(form).CurrentCell = Grid(form).Rows(0).Cells("UserName"))
+        ClickRow(Grid(form), 0)
         ClickButton(form, "@General_Delete")
         Settle(form)
         Console.WriteLine("mobile devices after delete: " & Rows(form, "UserName", "DeviceId"))
-        OnUi(form, Sub() form.Close())
+        PressButton(form, "@General_Close")
 
         ClickPanelButton(explorer, "ManageModulesButtonItem")
         ' No licence key was entered: the main window says so (its own message) before it shows the modules.
@@ -451,6 +487,51 @@ Public Module LogsAndUsersTry
         Settle(form)
         Console.WriteLine("licence modules: " & Rows(form, "Module", "Count"))
     End Sub
+End Module
+
+''' <summary>The log window and the set-up window (a list on each of its tabs), each closed with its Close button.</summary>
+Public Module CloseButtonTry
+    Public Sub Run(explorer As Windows.Forms.Form)
+        ClickPanelButton(explorer, "LogButtonItem")
+        Dim form = ExplorerTry.WaitForForm("Log")
+        Settle(form)
+        PressButton(form, "@General_Close")
+        Console.WriteLine("log window open after Close: " & OnUi(explorer, Function() form.Visible))
+        ClickPanelButton(explorer, "SetUpButtonItem")
+        Dim window = ExplorerTry.WaitForForm("AdministrationExplorer")
+        Dim users = ExplorerTry.WaitForForm("UsersForm")
+        Settle(users)
+        PressButton(users, "@General_Close")
+        Console.WriteLine("set-up window open after Close: " & OnUi(explorer, Function() window.Visible))
+    End Sub
+End Module
+
+''' <summary>
+''' demo signs out with the user menu's switch-account item (confirmed); second, signed in meanwhile, asks
+''' the stand-in how many other users are signed in, before and after.
+''' </summary>
+Public Module LogOutTry
+    Public Sub Run(explorer As Windows.Forms.Form)
+        Dim second = TabsTry.SignIn(0, "second", "second")
+        Console.WriteLine("others signed in before the log-out: " & OthersSignedIn(second))
+        UserInput.Press(CType(ExplorerTry.Member(explorer, "ButtonUserBasicSettings"), DevComponents.DotNetBar.BaseItem))
+        Threading.Thread.Sleep(1000)
+        UserInput.Press(CType(ExplorerTry.Member(explorer, "SwitchAccountLabelItem"), DevComponents.DotNetBar.BaseItem))
+        AnswerMessage("Yes")
+        ExplorerTry.WaitForForm("LoginForm")
+        Console.WriteLine("others signed in after the log-out: " & OthersSignedIn(second))
+    End Sub
+
+    ''' <summary>The count of other signed-in users the stand-in gives second (second's credentials lent to the process meanwhile).</summary>
+    Private Function OthersSignedIn(second As Global.GartaNia.Fundamentals.Model.Providers.WebService.Provider) As String
+        Dim lent = Global.GartaNia.Fundamentals.Model.Provider.SharedOnlineProvider
+        Global.GartaNia.Fundamentals.Model.Provider.SharedOnlineProvider = second
+        Try
+            Return Global.GartaNia.Fundamentals.Model.License.License.GetCountOtherActiveUsers(second, second.Session.Guid.ToString())
+        Finally
+            Global.GartaNia.Fundamentals.Model.Provider.SharedOnlineProvider = lent
+        End Try
+    End Function
 End Module
 
 ''' <summary>
@@ -466,9 +547,11 @@ Public Module CurrentUserTry
         Return CType(owner.GetType().GetProperty(name, Flags).GetValue(owner), T)
     End Function
 
+    ''' <summary>Clicks the item of the user's menu (the user's name at the top of the main window).</summary>
     Private Sub ClickItem(explorer As Windows.Forms.Form, name As String)
-        Dim item = Member(Of DevComponents.DotNetBar.BaseItem)(explorer, name)
-        explorer.BeginInvoke(New Windows.Forms.MethodInvoker(Sub() item.RaiseClick()))
+        UserInput.Press(Member(Of DevComponents.DotNetBar.BaseItem)(explorer, "ButtonUserBasicSettings"))
+        Threading.Thread.Sleep(1000)
+        UserInput.Press(Member(Of DevComponents.DotNetBar.BaseItem)(explorer, name))
     End Sub
 
     Public Sub Run(explorer As Windows.Forms.Form)
@@ -476,12 +559,10 @@ Public Module CurrentUserTry
 
         ClickItem(explorer, "EditEmailsLabelItem")
         Dim emails = ExplorerTry.WaitForForm("EditCurrentUserEmailsForm")
-        OnUi(emails, Sub()
-                         Dim row = AllControls(emails).OfType(Of Windows.Forms.Panel)().Last(Function(p) p.Controls.OfType(Of Windows.Forms.TextBox)().Any())
-                         row.Controls.OfType(Of Windows.Forms.TextBox)().First().Text = "demo@example.org"
-                         row.Controls.OfType(Of Windows.Forms.RadioButton)().First().Checked = True
-                     End Sub)
-        emails.BeginInvoke(New Windows.Forms.MethodInvoker(Sub() Member(Of DevComponents.DotNetBar.ButtonItem)(emails, "SaveButtonItem").RaiseClick()))
+        Dim row = OnUi(emails, Function() AllControls(emails).OfType(Of Windows.Forms.Panel)().Last(Function(p) p.Controls.OfType(Of Windows.Forms.TextBox)().Any()))
+        UserInput.TypeInto(OnUi(emails, Function() row.Controls.OfType(Of Windows.Forms.TextBox)().First()), "demo@example.org")
+        UserInput.Press(OnUi(emails, Function() row.Controls.OfType(Of Windows.Forms.RadioButton)().First()))
+        UserInput.Press(Member(Of DevComponents.DotNetBar.ButtonItem)(emails, "SaveButtonItem"))
         Settle(explorer)
         Console.WriteLine("basic settings after e-mail: " & OnUi(explorer, Function() Member(Of Windows.Forms.Control)(basic, "UserNameLabel").Text & " " & Member(Of Windows.Forms.Control)(basic, "UserEmailLabel").Text))
 
@@ -502,8 +583,8 @@ Public Module CurrentUserTry
 
         ClickItem(explorer, "EditHDLabelItem")
         Dim home = ExplorerTry.WaitForForm("EditCurrentUserHDForm")
-        OnUi(home, Sub() Member(Of Windows.Forms.Control)(home, "NewHDTextBox").Text = "/tmp/demo-home")
-        home.BeginInvoke(New Windows.Forms.MethodInvoker(Sub() Member(Of DevComponents.DotNetBar.ButtonItem)(home, "SaveButtonItem").RaiseClick()))
+        UserInput.TypeInto(Member(Of Windows.Forms.Control)(home, "NewHDTextBox"), "/tmp/demo-home")
+        UserInput.Press(Member(Of DevComponents.DotNetBar.ButtonItem)(home, "SaveButtonItem"))
         Settle(explorer)
         Console.WriteLine("home directory form closed: " & Not OnUi(explorer, Function() home.Visible))
     End Sub
@@ -518,8 +599,7 @@ Public Module TemplatesTry
         ClickPanelButton(explorer, "TemplatesButtonItem")
         Dim form = CType(ExplorerTry.WaitForForm("TemplateExplorerForm"), GartaNia.Client.UserInterface.Forms.TemplateExplorerForm)
         Dim root = OnUi(form, Function() form.TemplateTree.Nodes(0))
-        Dim letters = ExplorerTry.ShowChildren(form, root, "Letters")
-        OnUi(form, Sub() form.TemplateTree.SelectedNode = letters)
+        Dim letters = OpenChild(root, "Letters")
         Settle(form)
         Console.WriteLine("templates of Letters: " & OnUi(form, Function() String.Join(" | ", form.TemplateTreeExplorer.OUItemList.Select(Function(i) i.ItemName))))
 

@@ -1,0 +1,83 @@
+Imports System.Drawing
+Imports System.Windows.Forms
+
+''' <summary>
+''' The steps a user takes on the client's screen that the address book, tab and administration jobs
+''' share, each done through UserInput: a tree node clicked (scrolled into view first, as the user
+''' scrolls to it) and expanded with the Right key, a grid row clicked, a button pressed by its text, a
+''' message box read and answered.
+''' </summary>
+Public Module ScreenSteps
+
+    ''' <summary>Clicks the node in its tree (twice: a double-click).</summary>
+    Public Sub ClickNode(node As DevComponents.AdvTree.Node, Optional twice As Boolean = False)
+        Dim tree As Control = node.TreeControl
+        Dim where = OnUi(tree, Function()
+                                   node.EnsureVisible()
+                                   Dim bounds = node.Bounds
+                                   Return New Point(bounds.X + Math.Min(bounds.Width \ 2, 20), bounds.Y + bounds.Height \ 2)
+                               End Function)
+        UserInput.ClickAt(tree, where, twice)
+        Threading.Thread.Sleep(1000)
+    End Sub
+
+    ''' <summary>Clicks the node and expands it with the Right key; its children once loaded.</summary>
+    Public Function ExpandNode(node As DevComponents.AdvTree.Node) As List(Of DevComponents.AdvTree.Node)
+        ClickNode(node)
+        If Not OnUi(node.TreeControl, Function() node.Expanded) Then UserInput.Keys("Right")
+        Threading.Thread.Sleep(1000)
+        Return OnUi(node.TreeControl, Function() node.Nodes.Cast(Of DevComponents.AdvTree.Node)().ToList())
+    End Function
+
+    ''' <summary>Expands node, prints its children ("children of ...") and clicks the one named name.</summary>
+    Public Function OpenChild(node As DevComponents.AdvTree.Node, name As String) As DevComponents.AdvTree.Node
+        Dim children = ExpandNode(node)
+        Console.WriteLine("children of {0}: {1}", OnUi(node.TreeControl, Function() node.Text), String.Join(", ", children.Select(Function(c) OnUi(node.TreeControl, Function() c.Text))))
+        Dim child = children.First(Function(c) OnUi(node.TreeControl, Function() c.Text) = name)
+        ClickNode(child)
+        Return child
+    End Function
+
+    ''' <summary>Clicks the grid's row (its first shown cell), scrolled into view first.</summary>
+    Public Sub ClickRow(grid As DataGridView, index As Integer, Optional twice As Boolean = False)
+        Dim where = OnUi(grid, Function()
+                                   If Not grid.Rows(index).Displayed Then grid.FirstDisplayedScrollingRowIndex = index
+                                   Dim row = grid.GetRowDisplayRectangle(index, True)
+                                   Dim column = grid.Columns.GetFirstColumn(DataGridViewElementStates.Visible)
+                                   Dim cell = grid.GetCellDisplayRectangle(column.Index, index, True)
+                                   Return New Point(cell.X + Math.Min(cell.Width \ 2, 30), row.Y + row.Height \ 2)
+                               End Function)
+        UserInput.ClickAt(grid, where, twice)
+        Threading.Thread.Sleep(1000)
+    End Sub
+
+    ''' <summary>Presses the button of the window (or control) labelled text.</summary>
+    Public Sub PressButton(owner As Control, text As String)
+        UserInput.Press(OnUi(owner, Function() AllControls(owner).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = text)))
+    End Sub
+
+    ''' <summary>Waits for the client's message box, presses its button labelled answer; its title and text.</summary>
+    Public Function AnswerMessage(Optional answer As String = Nothing) As String
+        Dim box = ExplorerTry.WaitForForm("MessageBoxForm")
+        Dim said = OnUi(box, Function() box.Text & ": " & CStr(Member(box, "msgbox_text")))
+        Dim button = OnUi(box, Function() AllControls(box).OfType(Of Button)().First(Function(b) answer Is Nothing OrElse b.Text.Replace("&", "") = answer))
+        UserInput.Press(button)
+        Threading.Thread.Sleep(1000)
+        Return said
+    End Function
+
+    ''' <summary>
+    ''' Gives demo, in the test's copy of the data, the general functions that show the address book, journal,
+    ''' external publishing, mail list and digital post tabs and let it edit the agenda's settings (issue 38 gives
+    ''' them in the shipped data).
+    ''' </summary>
+    Public Sub GiveDemoTheTabs(data As String)
+        Dim document = XDocument.Load(data)
+        document.Root.Element("records").Add(
+            New XElement("OrganizationalRole", New XAttribute("roleId", "49"), New XAttribute("displayName", "Tabs"), New XAttribute("description", ""), New XAttribute("isPermissionLocked", "0"),
+                New XElement("functions", {78481, 78482, 78483, 78484, 78362}.Select(Function(f) New XElement("OrganizationalFunction", New XAttribute("functionId", f))))),
+            New XElement("AllowableUserPermission", New XAttribute("permissionId", "4900"), New XAttribute("roleId", "49"), New XAttribute("tableId", "165"), New XAttribute("recordId", "1"),
+                New XAttribute("userId", "1"), New XAttribute("allowed", "1"), New XAttribute("explicit", "1"), New XAttribute("isInherited", "0"), New XAttribute("name", "Demo User"), New XAttribute("roleName", "Tabs")))
+        document.Save(data)
+    End Sub
+End Module
