@@ -60,11 +60,13 @@ Partial Public Class JobHandler
                 Dim refusal As String = String.Format("User '{0}' was not found or the password is wrong.", caller.UserName)
                 answer = ExceptionAnswer("UserNotFoundException", refusal, refusal & " (WebService.PerformAuthentication)")
             Else
-                ' A user's calls after its log-out (the client's last saves) open no session until it logs in again.
+                ' A session is a signed-in user's: calls before a log-in (the log-in form's look-up of the
+                ' Windows account) open none, nor do a user's calls after its log-out (the client's last
+                ' saves) until it logs in again.
                 If name = "User_LoadByAccount" Then _LoggedOutUsers.Remove(caller.UserName.ToLowerInvariant())
-                If Not String.IsNullOrEmpty(caller.InstanceGuid) AndAlso Not _LoggedOutUsers.Contains(caller.UserName.ToLowerInvariant()) Then
+                If Not String.IsNullOrEmpty(caller.InstanceGuid) AndAlso Not String.IsNullOrEmpty(caller.UserName) AndAlso Not _LoggedOutUsers.Contains(caller.UserName.ToLowerInvariant()) Then
                     _Sessions(caller.InstanceGuid) = DateTime.Now
-                    If Not String.IsNullOrEmpty(caller.UserName) Then _SessionUsers(caller.InstanceGuid) = caller.UserName.ToLowerInvariant()
+                    _SessionUsers(caller.InstanceGuid) = caller.UserName.ToLowerInvariant()
                 End If
                 answer = RunJob(name, p, caller)
                 If name = "SaveLog" AndAlso IsLogOut(p) Then EndSessions(caller)
@@ -154,9 +156,9 @@ Partial Public Class JobHandler
             Case "GetCountOtherActiveUser"
                 Dim since As DateTime = DateTime.Now.AddMinutes(-ACTIVE_SESSION_MINUTES)
                 ' A user counts once, however many sessions it holds (each clone of a client's
-                ' provider opens a session of its own); a session without a user counts by itself.
+                ' provider opens a session of its own).
                 Return _Sessions.Where(Function(s) s.Value >= since AndAlso Not String.Equals(s.Key, P_(p, "guid"), StringComparison.OrdinalIgnoreCase)).
-                    Select(Function(s) If(_SessionUsers.ContainsKey(s.Key), "user:" & _SessionUsers(s.Key), s.Key)).Distinct().Count().ToString()
+                    Select(Function(s) _SessionUsers(s.Key)).Distinct().Count().ToString()
 
             ' ---- the organisation tree, files and documents ----
             Case "NodeBase_LoadTreeLevel"
