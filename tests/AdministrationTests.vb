@@ -61,9 +61,9 @@ Public Class AdministrationTests
         Dim data As XDocument = Nothing
         Dim output = RunJob("Labels", data)
         Assert.Contains("labels: @General_Currencies Valutaer | @Currency_CurrencyCode Valutakode", output)
-        Assert.Contains("labels after save: @General_Currencies Valutaer Møntsorter | @Currency_CurrencyCode Valutakode", output)
+        Assert.Contains("labels after save: @General_Currencies Valutaer Pengesorter | @Currency_CurrencyCode Valutakode", output)
         Dim label = Records(data, "Label").Single(Function(r) CStr(r.Attribute("alias")) = "@General_Currencies")
-        Assert.Contains(label.Descendants("CustomLabelItem"), Function(i) CStr(i.Attribute("text")) = "Møntsorter" AndAlso CStr(i.Attribute("language")) = "1")
+        Assert.Contains(label.Descendants("CustomLabelItem"), Function(i) CStr(i.Attribute("text")) = "Pengesorter" AndAlso CStr(i.Attribute("language")) = "1")
     End Sub
 
     <Fact>
@@ -171,6 +171,11 @@ Public Module AdministrationTry
             UserInput.Press(CType(ExplorerTry.Member(explorer, "StartButton"), DevComponents.DotNetBar.BaseItem))
             Threading.Thread.Sleep(1000)
         End If
+        ' A button of a menu button's menu (the context-menu editors): the menu is opened first.
+        If TypeOf button.Parent Is DevComponents.DotNetBar.ButtonItem Then
+            UserInput.Press(button.Parent)
+            Threading.Thread.Sleep(1000)
+        End If
         UserInput.Press(button)
     End Sub
 
@@ -198,7 +203,11 @@ Public Module AdministrationTry
             If OnUi(form, Function() Convert.ToBoolean(grid.Rows(row).Cells(column).Value)) <> CBool(value) Then UserInput.ClickAt(grid, where)
             Return
         End If
-        UserInput.ClickAt(grid, where)
+        ' The cell clicked a second time: after a message box the first click selects it without giving the grid the keyboard.
+        For attempt = 1 To 2
+            UserInput.ClickAt(grid, where)
+            Threading.Thread.Sleep(700)
+        Next
         UserInput.Type(CStr(value))
         UserInput.Keys("Return")
     End Sub
@@ -306,9 +315,14 @@ Public Module SettingsTry
         Console.WriteLine("CVR_User_Name: " & If(SettingValue(form), "(empty)"))
         Dim grid = CType(form.GetType().GetField("_Grid", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(form), Windows.Forms.DataGridView)
         ' The value cell of the setting's row clicked (scrolled to), the value typed, Return ends the edit.
+        ' Paged down to the setting's row (the first row clicked, then Page Down until the row shows).
+        ClickRow(grid, 0)
+        For page = 1 To 200
+            If OnUi(form, Function() SettingRow(grid).Displayed) Then Exit For
+            UserInput.Keys("Next")
+        Next
         Dim where = OnUi(form, Function()
                                    Dim row = SettingRow(grid)
-                                   grid.FirstDisplayedScrollingRowIndex = row.Index
                                    Dim cell = grid.GetCellDisplayRectangle(grid.Columns("Value").Index, row.Index, True)
                                    Return New Drawing.Point(cell.X + 20, cell.Y + cell.Height \ 2)
                                End Function)
@@ -337,7 +351,7 @@ Public Module LabelsTry
         Dim form = ExplorerTry.WaitForForm("LabelEditForm")
         Settle(form)
         Console.WriteLine("labels: " & Rows(form, "Alias", "OriginalText", "CustomText").Replace("  ", " ").Replace(" |", " |").TrimEnd())
-        SetCell(form, 0, "CustomText", "Møntsorter")
+        SetCell(form, 0, "CustomText", "Pengesorter")
         ClickButton(form, "@General_Save")
         Settle(form)
         Console.WriteLine("labels after save: " & Rows(form, "Alias", "OriginalText", "CustomText").Replace("  ", " ").TrimEnd())

@@ -43,7 +43,7 @@ Public Module ScreenSteps
         Dim where = OnUi(grid, Function()
                                    If Not grid.Rows(index).Displayed Then grid.FirstDisplayedScrollingRowIndex = index
                                    Dim row = grid.GetRowDisplayRectangle(index, True)
-                                   Dim column = grid.Columns.GetFirstColumn(DataGridViewElementStates.Visible)
+                                   Dim column = grid.Columns.Cast(Of DataGridViewColumn)().Where(Function(c) c.Visible).OrderBy(Function(c) c.DisplayIndex).First()
                                    Dim cell = grid.GetCellDisplayRectangle(column.Index, index, True)
                                    Return New Point(cell.X + Math.Min(cell.Width \ 2, 30), row.Y + row.Height \ 2)
                                End Function)
@@ -62,7 +62,7 @@ Public Module ScreenSteps
         Dim said = OnUi(box, Function() box.Text & ": " & CStr(Member(box, "msgbox_text")))
         Dim button = OnUi(box, Function() AllControls(box).OfType(Of Button)().First(Function(b) answer Is Nothing OrElse b.Text.Replace("&", "") = answer))
         UserInput.Press(button)
-        Threading.Thread.Sleep(1000)
+        Threading.Thread.Sleep(2000)
         Return said
     End Function
 
