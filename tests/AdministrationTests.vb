@@ -208,6 +208,7 @@ Public Module AdministrationTry
             UserInput.ClickAt(grid, where)
             Threading.Thread.Sleep(700)
         Next
+        UserInput.Keys("ctrl+a")
         UserInput.Type(CStr(value))
         UserInput.Keys("Return")
     End Sub
