@@ -4,7 +4,7 @@
 Public Class FormsTests
 
     <Fact>
-    Public Sub FormsExplorerListsFormFoldersAndForms_ANewFormFolderIsSavedUnderTheSelectedUnit_AFormIsFilledInThere()
+    Public Sub FormsExplorerListsFormFoldersAndForms_ANewFormFolderIsSavedInTheSelectedFile_AFormIsFilledInThere()
         Dim port = ServerStandIn.FreePort()
         Dim dataFile = ServerStandIn.CopyData()
         Dim server = ServerStandIn.Start(port, dataFile, ServerStandIn.LogTo("FormsTests.server.log"))
@@ -17,12 +17,13 @@ Public Class FormsTests
         Assert.Contains("children of @Designer_Forms: Form data" & vbLf, output)
         Assert.Contains("forms of Form data: Complaint" & vbLf, output)
         Assert.Contains("default: True" & vbLf & "confirm: @General_Delete: Complaint?" & vbLf, output)
-        Assert.Matches("children of Legal: [^\n]*Applications", output)
+        Assert.Matches("children of 2026-0001 Office lease: [^\n]*Applications", output)
         Dim data = XDocument.Load(dataFile)
         ' Drafts, made and deleted again, is gone; Applications, in use, stays.
         Dim folder = data.Root.Element("records").Elements("FormFolder").Single()
-        Assert.Equal({"Applications", "2", "1"}, {CStr(folder.Attribute("name")), CStr(folder.Attribute("parentId")), CStr(folder.Attribute("parentType"))})
+        Assert.Equal({"Applications", "100", "3"}, {CStr(folder.Attribute("name")), CStr(folder.Attribute("parentId")), CStr(folder.Attribute("parentType"))})
         Assert.Contains("saved empty: False, @Validation_RequiredFieldsAreNotFilledOut" & vbLf, output)
+        Assert.Contains("children of 2026-0001 Office lease after the deletes: Applications" & vbLf, output)
         Assert.Contains("window open: False" & vbLf & "shown again: Details=Room 12, Subject=Broken window" & vbLf, output)
         Assert.Contains("delete Applications: @General_InUse" & vbLf, output)
         Assert.Contains("delete Drafts: (no message)" & vbLf, output)
@@ -35,9 +36,8 @@ End Class
 
 ''' <summary>
 ''' The forms explorer, opened from the administration panel: its tree's form folders, and the forms
-''' of a folder in its grid when the folder is selected, one of them made the default and deleted there. Then a new form folder under the unit Legal
-''' of the main window's tree (the new form folder button), named in the client's name box. Last, form
-''' folders deleted from the tree.
+''' of a folder in its grid when the folder is selected, one of them made the default and deleted there. Then a new form folder in the file 2026-0001 Office lease
+''' (the New items menu), a form filled in there and opened again, and form folders deleted from the tree.
 ''' </summary>
 Public Module FormsTry
     Public Sub Run(explorer As Windows.Forms.Form)
@@ -45,96 +45,82 @@ Public Module FormsTry
         Dim form = ExplorerTry.WaitForForm("MetaFormsExplorerForm")
         Threading.Thread.Sleep(3000)
         Dim formsTree = CType(Member(form, "FormDesignerTree"), DevComponents.AdvTree.AdvTree)
-        Dim folder = ExplorerTry.ShowChildren(form, OnUi(form, Function() formsTree.Nodes(0)), "Form data")
-        OnUi(form, Sub() formsTree.SelectedNode = folder)
+        OpenChild(OnUi(form, Function() formsTree.Nodes(0)), "Form data")
         Settle(form)
         Dim grid = CType(Member(Member(form, "MetaFormExplorer"), "MetaFormTreeExplorerDataGridView"), Windows.Forms.DataGridView)
         Console.WriteLine("forms of Form data: " & OnUi(form, Function() String.Join(", ", grid.Rows.Cast(Of Windows.Forms.DataGridViewRow)().Select(Function(r) Convert.ToString(r.Cells("ItemName").Value)))))
 
         ' The form made the default of its type, then deleted, with the forms explorer's buttons (its
-        ' row selected in the focused grid), the user confirming.
-        OnUi(form, Sub()
-                       grid.Focus()
-                       grid.ClearSelection()
-                       grid.Rows(0).Selected = True
-                   End Sub)
-        Dim defaultButton = CType(Member(form, "SetAsDefaultButtonItem"), DevComponents.DotNetBar.ButtonItem)
-        OnUi(form, Sub() defaultButton.RaiseClick())
+        ' row clicked in the grid), the user confirming.
+        ClickRow(grid, 0)
+        UserInput.Press(CType(Member(form, "SetAsDefaultButtonItem"), DevComponents.DotNetBar.ButtonItem))
+        Threading.Thread.Sleep(1500)
         Console.WriteLine("default: " & Global.GartaNia.Fundamentals.Model.MetaForms.Form.LoadById(Global.GartaNia.Client.Common.MyApplication.Provider, 1).IsDefault)
-        Dim deleteButton = CType(Member(form, "DeleteButtonItem"), DevComponents.DotNetBar.ButtonItem)
-        form.BeginInvoke(New Windows.Forms.MethodInvoker(Sub() deleteButton.RaiseClick()))
-        Dim confirm = ExplorerTry.WaitForForm("MessageBoxForm")
-        Console.WriteLine("confirm: " & OnUi(confirm, Function() CStr(Member(confirm, "msgbox_text"))))
-        OnUi(confirm, Sub() confirm.Controls.OfType(Of Windows.Forms.Button)().First(Function(b) b.Text.Replace("&", "") = "Yes").PerformClick())
-        Threading.Thread.Sleep(3000)
+        UserInput.Press(CType(Member(form, "DeleteButtonItem"), DevComponents.DotNetBar.ButtonItem))
+        Console.WriteLine("confirm: " & AnswerMessage("Yes").Split({": "}, 2, StringSplitOptions.None)(1))
+        Threading.Thread.Sleep(2000)
 
+        ' A form folder made in the office lease file (the New items menu's new form folder button), named in the client's name box.
         Dim tree = CType(Member(explorer, "OUTree"), DevComponents.AdvTree.AdvTree)
-        Dim legal = ExplorerTry.ShowChildren(explorer, OnUi(explorer, Function() tree.Nodes(0)), "Legal")
-        NewFormFolder(explorer, tree, legal, "Applications")
-        Dim applications = ExplorerTry.ShowChildren(explorer, legal, "Applications")
+        Dim lease = OpenChild(OpenChild(OpenChild(OnUi(explorer, Function() tree.Nodes(0)), "Legal"), "Contracts"), "2026-0001 Office lease")
+        NewFormFolder(explorer, "Applications")
+        Dim applications = OpenChild(lease, "Applications")
 
         ' A form filled in there (the new workflow form button's form): saved first with its mandatory
         ' field empty, then filled in.
-        OnUi(explorer, Sub() tree.SelectedNode = applications)
-        Settle(explorer)
-        Dim formButton = OnUi(explorer, Function() CType(Member(explorer, "NewWorkflowFormButtonItem"), DevComponents.DotNetBar.ButtonItem).SubItems.Cast(Of DevComponents.DotNetBar.ButtonItem)().Single(Function(b) b.Text = "Request"))
-        explorer.BeginInvoke(New Windows.Forms.MethodInvoker(Sub() formButton.RaiseClick()))
+        PressSubItem(explorer, "NewWorkflowFormButtonItem", "Request")
         Dim host = ExplorerTry.WaitForForm("DocumentBaseHost")
+        Threading.Thread.Sleep(1000)
         Dim design = CType(Member(host, "InnerControl"), Global.GartaNia.Client.UserInterface.BaseClasses.GartaNiaObjectDocumentBase)
         Dim boxes = OnUi(host, Function() AllControls(design).OfType(Of Windows.Forms.TextBox)().ToDictionary(Function(b) b.Name))
-        OnUi(host, Sub() boxes("Details").Text = "Room 12")
-        Console.WriteLine("saved empty: " & OnUi(host, Function() design.ValidateAndSave()) & ", " &
+        Dim save = OnUi(host, Function() AllControls(design).OfType(Of Windows.Forms.Button)().Single())
+        UserInput.TypeInto(boxes("Details"), "Room 12")
+        UserInput.Press(save)
+        Threading.Thread.Sleep(1500)
+        Console.WriteLine("saved empty: " & Not OnUi(host, Function() host.Visible) & ", " &
                           OnUi(host, Function() CType(Member(design, "DocumentBaseErrorProvider"), Windows.Forms.ErrorProvider).GetError(boxes("Subject"))))
-        OnUi(host, Sub() boxes("Subject").Text = "Broken window")
-        host.BeginInvoke(New Windows.Forms.MethodInvoker(Sub() AllControls(design).OfType(Of Windows.Forms.Button)().Single().PerformClick()))
+        UserInput.TypeInto(boxes("Subject"), "Broken window")
+        UserInput.Press(save)
         Threading.Thread.Sleep(3000)
-        Console.WriteLine("window open: " & OnUi(explorer, Function() Windows.Forms.Application.OpenForms.OfType(Of Windows.Forms.Form)().Any(Function(f) f.GetType().Name = "DocumentBaseHost")))
+        Console.WriteLine("window open: " & OnUi(explorer, Function() Windows.Forms.Application.OpenForms.OfType(Of Windows.Forms.Form)().Any(Function(f) f.GetType().Name = "DocumentBaseHost" AndAlso f.Visible)))
 
-        ' The saved form data opened again (the properties job of a form data item).
-        Dim reopen As New Global.GartaNia.Client.ActionModel.FormDataAction() With {.Job = Global.GartaNia.Fundamentals.Enums.Job.FormDataAction,
-            .Id = CType(Member(design, "FormData"), Global.GartaNia.Fundamentals.Model.WFForm.FormData).FormDataId}
-        explorer.BeginInvoke(New Windows.Forms.MethodInvoker(Sub() Call New Global.GartaNia.Client.ActionModel.Action(reopen).Execute()))
+        ' The saved form data opened again: a double-click on it in the folder's list.
+        ClickNode(applications)
+        Threading.Thread.Sleep(2000)
+        ClickRow(CType(Member(Member(explorer, "OUTreeExplorer"), "OUTreeExplorerDataGridView"), Windows.Forms.DataGridView), 0, twice:=True)
         host = ExplorerTry.WaitForForm("DocumentBaseHost")
+        Threading.Thread.Sleep(1000)
         Console.WriteLine("shown again: " & OnUi(host, Function() String.Join(", ", AllControls(host).OfType(Of Windows.Forms.TextBox)().Select(Function(b) b.Name & "=" & b.Text))))
-        OnUi(host, Sub() host.Close())
+        UserInput.Press(OnUi(host, Function() AllControls(host).OfType(Of Windows.Forms.Button)().First()))
+        Threading.Thread.Sleep(2000)
 
-        ' The form folders deleted from the tree (its delete key): Applications holds the form data,
+        ' The form folders deleted from the tree (the ribbon's Delete button): Applications holds the form data,
         ' so the client refuses with its message; an empty new one, Drafts, is deleted.
-        Console.WriteLine("delete Applications: " & DeleteFormFolder(explorer, tree, applications))
-        NewFormFolder(explorer, tree, legal, "Drafts")
-        Console.WriteLine("delete Drafts: " & DeleteFormFolder(explorer, tree, ExplorerTry.ShowChildren(explorer, legal, "Drafts")))
-        ExplorerTry.ShowChildren(explorer, legal, "Applications")
+        Console.WriteLine("delete Applications: " & DeleteFormFolder(explorer, applications))
+        ClickNode(lease)
+        NewFormFolder(explorer, "Drafts")
+        Console.WriteLine("delete Drafts: " & DeleteFormFolder(explorer, OpenChild(lease, "Drafts")))
+        ExpandNode(lease)
+        Console.WriteLine("children of 2026-0001 Office lease after the deletes: " & AgendaMoreTry.NodeNames(explorer, lease))
     End Sub
 
-    ''' <summary>A new form folder under the node, named in the client's name box (the new form folder button).</summary>
-    Private Sub NewFormFolder(explorer As Windows.Forms.Form, tree As DevComponents.AdvTree.AdvTree, parent As DevComponents.AdvTree.Node, name As String)
-        OnUi(explorer, Sub() tree.SelectedNode = parent)
-        Dim button = CType(Member(explorer, "NewFormFolderButtonItem"), DevComponents.DotNetBar.ButtonItem)
-        explorer.BeginInvoke(New Windows.Forms.MethodInvoker(Sub() button.RaiseClick()))
+    ''' <summary>A new form folder under the selected node, named in the client's name box (the New items menu's new form folder button).</summary>
+    Private Sub NewFormFolder(explorer As Windows.Forms.Form, name As String)
+        PressItem(explorer, "NewItemsButton")
+        PressItem(explorer, "NewFormFolderButtonItem")
         Dim box = ExplorerTry.WaitForForm("Form")
-        OnUi(box, Sub()
-                      AllControls(box).OfType(Of Windows.Forms.TextBox)().First().Text = name
-                      AllControls(box).OfType(Of Windows.Forms.Button)().First(Function(b) b.Text = "OK").PerformClick()
-                  End Sub)
-        Threading.Thread.Sleep(5000)
+        UserInput.TypeInto(OnUi(box, Function() AllControls(box).OfType(Of Windows.Forms.TextBox)().First()), name)
+        PressButton(box, "OK")
+        Threading.Thread.Sleep(4000)
     End Sub
 
-    ''' <summary>Deletes the form folder node as the tree's delete key does, confirming; the client's messages after the confirmation.</summary>
-    Private Function DeleteFormFolder(explorer As Windows.Forms.Form, tree As DevComponents.AdvTree.AdvTree, node As DevComponents.AdvTree.Node) As String
-        OnUi(explorer, Sub()
-                           tree.SelectedNode = node
-                           tree.Focus()
-                       End Sub)
-        explorer.BeginInvoke(New Windows.Forms.MethodInvoker(Sub() explorer.GetType().GetMethod("DeleteButtonPerformAction").Invoke(explorer, Nothing)))
-        Dim confirm = ExplorerTry.WaitForForm("MessageBoxForm")
-        OnUi(confirm, Sub() confirm.Controls.OfType(Of Windows.Forms.Button)().First(Function(b) b.Text.Replace("&", "") = "Yes").PerformClick())
-        Threading.Thread.Sleep(3000)
-        Dim message = OnUi(explorer, Function() Windows.Forms.Application.OpenForms.OfType(Of Windows.Forms.Form)().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm"))
-        If message Is Nothing Then Return "(no message)"
-        Return OnUi(message, Function()
-                                 Dim text = CStr(Member(message, "msgbox_text"))
-                                 message.Close()
-                                 Return text
-                             End Function)
+    ''' <summary>Deletes the form folder node with the ribbon's Delete button (the node clicked in the tree), confirming; the client's message after the confirmation.</summary>
+    Private Function DeleteFormFolder(explorer As Windows.Forms.Form, node As DevComponents.AdvTree.Node) As String
+        ClickNode(node)
+        PressItem(explorer, "DeleteButtonItem")
+        AnswerMessage("Yes")
+        Threading.Thread.Sleep(2000)
+        If Not OnUi(explorer, Function() Windows.Forms.Application.OpenForms.OfType(Of Windows.Forms.Form)().Any(Function(f) f.GetType().Name = "MessageBoxForm" AndAlso f.Visible)) Then Return "(no message)"
+        Return AnswerMessage().Split({": "}, 2, StringSplitOptions.None)(1)
     End Function
 End Module

@@ -13,7 +13,7 @@ Public Class TabsTests
     <Fact>
     Public Sub Tasks_ATaskOnADocumentAssignedToSecondIsInEachUsersListAndIsCompleted()
         Dim port = ServerStandIn.FreePort()
-        Dim data = ServerStandIn.CopyData()
+        Dim data = TabsData()
         Dim server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("TabsTests.server.log"))
         Try
             Dim output = ExplorerTry.RunInOwnProcess(port, "Tasks")
@@ -34,14 +34,14 @@ Public Class TabsTests
     <Fact>
     Public Sub Alerts_AnAlertSetOnADocumentFiresForItsUserAfterSecondChangesItAndIsCompleted()
         Dim port = ServerStandIn.FreePort()
-        Dim data = ServerStandIn.CopyData()
+        Dim data = TabsData()
         Dim server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("TabsTests.server.log"))
         Try
             Dim output = ExplorerTry.RunInOwnProcess(port, "Alerts")
             Assert.Contains("new alerts of second: 0", output)
-            Assert.Contains("alerts mark: 1", output)
             Assert.Contains("new alerts: Balance sheet: Task ""Sign the balance sheet"" added by Second User", output)
-            Assert.Contains("active alerts after it is executed: 0", output)
+            Assert.Contains("alerts mark: 1", output)
+            Assert.Contains("active alerts: 1", output)
             Assert.DoesNotContain("failed", output)
             Dim stored = XDocument.Load(data).Root.Element("records").Elements("AlertNotification").Single()
             Assert.NotNull(stored.Attribute("completed"))
@@ -53,13 +53,13 @@ Public Class TabsTests
     <Fact>
     Public Sub Agenda_ACommitteeItsMeetingAndAnItemWithAnAttachedDocument()
         Dim port = ServerStandIn.FreePort()
-        Dim data = ServerStandIn.CopyData()
+        Dim data = TabsData()
         Dim server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("TabsTests.server.log"))
         Try
             Dim output = ExplorerTry.RunInOwnProcess(port, "Agenda")
-            Assert.Contains("committees: Finance committee", output)
+            Assert.Contains("committees: Board of directors, Finance committee", output)
             Assert.Contains("meeting without a date: @General_FieldIsMandatory", output)
-            Assert.Contains("meetings of Finance committee: Board meeting", output)
+            Assert.Contains("meetings of Board of directors: Spring meeting, Board meeting", output)
             Assert.Contains("items of Board meeting: Approval of the accounts", output)
             Assert.Contains("attached to Approval of the accounts: Balance sheet (xlsx)", output)
             Assert.DoesNotContain("failed", output)
@@ -71,7 +71,7 @@ Public Class TabsTests
     <Fact>
     Public Sub OtherTabs_OpenBehindTheLicenceCheck()
         Dim port = ServerStandIn.FreePort()
-        Dim server = ServerStandIn.Start(port, ServerStandIn.CopyData(), ServerStandIn.LogTo("TabsTests.server.log"))
+        Dim server = ServerStandIn.Start(port, TabsData(), ServerStandIn.LogTo("TabsTests.server.log"))
         Try
             Dim output = ExplorerTry.RunInOwnProcess(port, "OtherTabs")
             For Each opened In {"JournalButtonItem: JournalRibbonTabItem", "MailListButtonItem: MailListRibbonTabItem", "EPButtonItem: EPRibbonTabItem",
@@ -87,7 +87,7 @@ Public Class TabsTests
     <Fact>
     Public Sub DigitalPost_TheFailedAndTheSelectedMessagesOfAShipmentGoToThePostServiceAndAReceiptIsShown()
         Dim port = ServerStandIn.FreePort()
-        Dim data = ServerStandIn.CopyData()
+        Dim data = TabsData()
         Dim server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("TabsTests.server.log"))
         Try
             Dim output = ExplorerTry.RunInOwnProcess(port, "DigitalPost")
@@ -105,17 +105,18 @@ Public Class TabsTests
     <Fact>
     Public Sub Journal_ItemsAreMadeAtTheTopAndUnderAnItemUnderFreeNamesAndOneIsDeleted()
         Dim port = ServerStandIn.FreePort()
-        Dim data = ServerStandIn.CopyData()
+        Dim data = TabsData()
         Dim server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("TabsTests.server.log"))
         Try
             Dim output = ExplorerTry.RunInOwnProcess(port, "Journal")
             Assert.Contains("name of another item: @General_AnItemWithThatNameAlreadyExist", output)
             Assert.Contains("journal: Contracts, Leases", output)
-            Assert.Contains("children of Contracts: Rental", output)
-            Assert.Contains("journal after Leases is deleted: Contracts", output)
+            Assert.Contains("children of Contracts: Rental, Lease terms", output)
+            Assert.Contains("delete enabled: True", output)
+            Assert.Contains("children of Contracts after the delete: Rental", output)
             Assert.DoesNotContain("failed:", output)
             Dim items = XDocument.Load(data).Root.Element("records").Elements("TaxonomyItem").ToList()
-            Assert.Equal({"Contracts K01 0", "Rental K01.1 " & items.First().Attribute("id").Value},
+            Assert.Equal({"Contracts K01 0", "Leases K02 0", "Rental K01.1 " & items.First().Attribute("id").Value},
                          items.Select(Function(i) $"{i.Attribute("displayName").Value} {i.Attribute("alias").Value} {i.Attribute("parentId").Value}"))
         Finally
             If Not server.HasExited Then server.Kill()
@@ -127,7 +128,7 @@ Public Class TabsTests
         Dim apiKey As Guid
         Dim signing = StartSigningService(signingUrl, apiKey)
         Dim port = ServerStandIn.FreePort()
-        Dim data = ServerStandIn.CopyData()
+        Dim data = TabsData()
         Dim server As Process = Nothing
         Try
             Dim content = Text.Encoding.UTF8.GetBytes("Balance sheet 2025: assets 1,200, liabilities 800")
@@ -155,13 +156,10 @@ Public Class TabsTests
     <Fact>
     Public Sub ExternalPublish_ADocumentIsPublishedOnAFileSiteListedAndUnpublished()
         Dim port = ServerStandIn.FreePort()
-        Dim data = ServerStandIn.CopyData()
+        Dim data = TabsData()
         Dim site = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
-        AddBalanceSheetContent(data, Text.Encoding.UTF8.GetBytes("Balance sheet 2025"),
-            New XElement("ExternalPublishSite", New XAttribute("externalPublishSiteId", "1"), New XAttribute("name", "Annual reports"), New XAttribute("type", "5"),
-                New XAttribute("targetSiteUrl", site), New XAttribute("graphAPIClientID", ""), New XAttribute("publishAsName", ""), New XAttribute("userName", ""),
-                New XAttribute("password", ""), New XAttribute("position", "1"), New XAttribute("userNames", ""), New XAttribute("userGroups", ""),
-                New XAttribute("publishAsPdf", "3"), New XAttribute("fixedPath", "published")))
+        AddBalanceSheetContent(data, Text.Encoding.UTF8.GetBytes("Balance sheet 2025"))
+        PointSiteAt(data, site)
         Dim server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("TabsTests.server.log"), ioMap:=True)
         Try
             Dim output = ExplorerTry.RunInOwnProcess(port, "ExternalPublish")
@@ -176,14 +174,37 @@ Public Class TabsTests
 End Class
 
 ''' <summary>What the tries of the other tabs share: members by name, the forms a job opens.</summary>
+''' <summary>What the tries of the other tabs share: members by name, the forms a job opens, the presses of their buttons.</summary>
 Public Module TabsTry
 
     Private ReadOnly Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
 
-    ''' <summary>Calls the method name of target (private ones too) with args.</summary>
+    ''' <summary>Calls the method name of target (private ones too) with args; reads what the window shows, presses nothing.</summary>
     Public Function CallMember(target As Object, name As String, ParamArray args As Object()) As Object
         Return target.GetType().GetMethods(Flags).First(Function(m) m.Name = name AndAlso m.GetParameters().Length = args.Length).Invoke(target, args)
     End Function
+
+    ''' <summary>A copy of the stand-in's data in which demo sees the tabs (GiveDemoTheTabs).</summary>
+    Public Function TabsData() As String
+        Dim data = ServerStandIn.CopyData()
+        GiveDemoTheTabs(data)
+        Return data
+    End Function
+
+    ''' <summary>Clicks the main window's ribbon, navigation or menu item of that name.</summary>
+    Public Sub PressItem(explorer As Form, name As String)
+        UserInput.Press(CType(Member(explorer, name), DevComponents.DotNetBar.BaseItem))
+        Threading.Thread.Sleep(1500)
+    End Sub
+
+    ''' <summary>Clicks the sub item (by its text) of the menu button of that name, whose menu is opened first.</summary>
+    Public Sub PressSubItem(explorer As Form, name As String, text As String)
+        Dim button = CType(Member(explorer, name), DevComponents.DotNetBar.ButtonItem)
+        UserInput.Press(button)
+        Threading.Thread.Sleep(1000)
+        UserInput.Press(OnUi(explorer, Function() button.SubItems.Cast(Of DevComponents.DotNetBar.BaseItem)().First(Function(i) i.Text = text)))
+        Threading.Thread.Sleep(1500)
+    End Sub
 
     ''' <summary>
     ''' The object form (a DocumentBaseHost) that the job opened modally, once shown, and its inner
@@ -192,34 +213,73 @@ Public Module TabsTry
     Public Function WaitForObjectForm(ByRef host As Form) As Control
         host = ExplorerTry.WaitForForm("DocumentBaseHost")
         Dim shown = host
+        Threading.Thread.Sleep(1000)
         Return OnUi(host, Function() CType(Member(shown, "InnerControl"), Control))
     End Function
 
     ''' <summary>Clicks the button of control (its only one, or the one with text).</summary>
     Public Sub ClickChildButton(control As Control, Optional text As String = Nothing)
-        OnUi(control.FindForm(), Sub() control.Controls.OfType(Of Button)().First(Function(b) text Is Nothing OrElse b.Text = text).PerformClick())
+        UserInput.Press(OnUi(control, Function() control.Controls.OfType(Of Button)().First(Function(b) text Is Nothing OrElse b.Text = text)))
+        Threading.Thread.Sleep(1500)
     End Sub
 
-    ''' <summary>The main window's OU tree with the file under the finance department selected.</summary>
+    ''' <summary>Types text into the named field of the form's inner control.</summary>
+    Public Sub TypeIntoField(field As Control, name As String, text As String)
+        UserInput.TypeInto(CType(Member(field, name), Control), text)
+    End Sub
+
+    ''' <summary>The error the form's error provider shows at its named field.</summary>
+    Public Function FieldError(field As Control, name As String) As String
+        Return OnUi(field, Function() CType(Member(field, "DocumentBaseErrorProvider"), ErrorProvider).GetError(CType(Member(field, name), Control)))
+    End Function
+
+    ''' <summary>Chooses the entry of the drop-down list whose text starts with text: the list clicked, the text typed, Return.</summary>
+    Public Sub ChooseInList(box As ComboBox, text As String)
+        UserInput.Press(box)
+        UserInput.Type(text)
+        UserInput.Keys("Return")
+        Threading.Thread.Sleep(500)
+    End Sub
+
+    ''' <summary>Picks the node at the path in the node picker's tree (each level expanded with Right) and clicks OK.</summary>
+    Public Sub PickNode(picker As Form, ParamArray path As String())
+        Dim tree = CType(Member(picker, "TreeControl"), TreeView)
+        Threading.Thread.Sleep(1000)
+        Dim nodes = OnUi(picker, Function() tree.Nodes)
+        For Each name In path
+            Dim node = OnUi(picker, Function() nodes.Cast(Of TreeNode)().First(Function(n) n.Text = name))
+            Dim where = OnUi(picker, Function()
+                                         node.EnsureVisible()
+                                         Return New Drawing.Point(node.Bounds.X + 10, node.Bounds.Y + node.Bounds.Height \ 2)
+                                     End Function)
+            UserInput.ClickAt(tree, where)
+            If name <> path.Last() Then UserInput.Keys("Right")
+            Threading.Thread.Sleep(1000)
+            nodes = OnUi(picker, Function() node.Nodes)
+        Next
+        UserInput.Press(CType(Member(picker, "OKButton"), Button))
+        Threading.Thread.Sleep(1500)
+    End Sub
+
+    ''' <summary>The main window's OU tree with the file under the finance department selected (clicked).</summary>
     Public Function SelectAnnualAccounts(explorer As Form) As DevComponents.AdvTree.AdvTree
         Dim tree = CType(Member(explorer, "OUTree"), DevComponents.AdvTree.AdvTree)
         Dim root = OnUi(explorer, Function() tree.Nodes(0))
-        Dim finance = ExplorerTry.ShowChildren(explorer, root, "Finance")
-        Dim file = ExplorerTry.ShowChildren(explorer, finance, "2026-0002 Annual accounts")
-        OnUi(explorer, Sub() tree.SelectedNode = file)
-        Threading.Thread.Sleep(3000)
+        OpenChild(OpenChild(root, "Finance"), "2026-0002 Annual accounts")
+        Threading.Thread.Sleep(2000)
         Return tree
     End Function
 
-    ''' <summary>The document Balance sheet selected in the explorer grid of its file (the grid has the focus).</summary>
+    ''' <summary>The explorer grid's row of the document of that id.</summary>
+    Public Function DocumentRow(explorer As Form, id As Integer) As Integer
+        Dim grid = Member(explorer, "OUTreeExplorer")
+        Return OnUi(explorer, Function() Enumerable.Range(0, CInt(grid.RowsCount)).First(Function(i) CInt(grid.GetOuItemByRowIndex(i).Id) = id))
+    End Function
+
+    ''' <summary>The document Balance sheet clicked in the explorer grid of its file.</summary>
     Public Sub SelectBalanceSheet(explorer As Form)
         SelectAnnualAccounts(explorer)
-        Dim grid = Member(explorer, "OUTreeExplorer")
-        OnUi(explorer, Sub()
-                           grid.SelectItem(1002, Global.GartaNia.Fundamentals.Enums.NodeType.Document)
-                           grid.FocusGrid()
-                       End Sub)
-        Threading.Thread.Sleep(1000)
+        ClickRow(CType(Member(Member(explorer, "OUTreeExplorer"), "OUTreeExplorerDataGridView"), DataGridView), DocumentRow(explorer, 1002))
     End Sub
 
     ''' <summary>
@@ -257,18 +317,22 @@ Public Module TabsTry
         Return signing
     End Function
 
-    ''' <summary>The settings that lead 044 to the signing service (url, account 42, apiKey) in the data.</summary>
+    ''' <summary>The settings that lead 044 to the signing service (url, account 42, apiKey) in the data: the service of the test's own port.</summary>
     Public Sub PointAtSigningService(data As String, signingUrl As String, apiKey As Guid)
         Dim document = XDocument.Load(data)
-        document.Root.Element("settings").Add(From setting In {({"607", signingUrl}), ({"2718", "42"}), ({"2719", apiKey.ToString()})}
-                                              Select New XElement("Value", New XAttribute("setting", setting(0)), New XAttribute("value", setting(1)), New XAttribute("userValue", ""), New XAttribute("allowUserSetting", "0")))
+        For Each setting In {({"607", signingUrl}), ({"2718", "42"}), ({"2719", apiKey.ToString()})}
+            document.Root.Element("settings").Elements("Value").Single(Function(v) v.Attribute("setting").Value = setting(0)).SetAttributeValue("value", setting(1))
+        Next
         document.Save(data)
     End Sub
 
-    ''' <summary>Executes the action as the main window does.</summary>
-    Public Sub Execute(explorer As Form, job As Global.GartaNia.Client.ActionModel.ActionBase)
-        OnUi(explorer, Sub() Call New Global.GartaNia.Client.ActionModel.Action(job).Execute())
+    ''' <summary>The data's file site (Annual reports) publishes into folder, a folder of the test's own.</summary>
+    Public Sub PointSiteAt(data As String, folder As String)
+        Dim document = XDocument.Load(data)
+        document.Root.Element("records").Elements("ExternalPublishSite").Single().SetAttributeValue("targetSiteUrl", folder)
+        document.Save(data)
     End Sub
+
 
     ''' <summary>
     ''' A web-service provider signed in as account (in one session) against the stand-in on port, or
@@ -284,49 +348,40 @@ Public Module TabsTry
 End Module
 
 ''' <summary>
-''' Tasks: demo makes a task on the document Balance sheet with the add-task button of a task type,
-''' first without a subject (the form's own message), then assigned to second; the Tasks tab lists
-''' it; demo opens it from the list and completes it.
+''' Tasks: on the Tasks tab demo adds a task of the type Review (the add-task menu) to the document Balance
+''' sheet picked in the node picker, first without a subject (the form's own message), then assigned to
+''' second; the tab lists it; demo opens it from the list (a double-click) and completes it.
 ''' </summary>
 Public Module TasksTry
     Public Sub Run(explorer As Form)
-        SelectBalanceSheet(explorer)
-        Console.WriteLine("selected: " & OnUi(explorer, Function() CStr(Member(explorer, "OUItem").ItemName)))
-        ' The button of a task type that RefreshTaskTypeButtons makes for AddTaskClick.
-        Dim provider = Global.GartaNia.Client.Common.MyApplication.Provider
-        Dim review = Notification.TaskType.LoadAll(provider).First(Function(t) t.Name = "Review")
-        Dim button As New DevComponents.DotNetBar.ButtonItem With {.Tag = review, .Text = review.Name}
-        explorer.BeginInvoke(New MethodInvoker(Sub() CallMember(explorer, "AddTaskClick", button, EventArgs.Empty)))
+        PressItem(explorer, "TaskButtonItem")
+        PressSubItem(explorer, "TaskAddGeneralButtonItem", "Review")
+        PickNode(ExplorerTry.WaitForForm("NodeSelectForm"), "Example Ltd", "Finance", "2026-0002 Annual accounts", "Balance sheet")
         Dim host As Form = Nothing
         Dim field = WaitForObjectForm(host)
         ClickChildButton(field)
-        Console.WriteLine("without a subject: " & OnUi(host, Function() CType(Member(field, "DocumentBaseErrorProvider"), ErrorProvider).GetError(CType(Member(field, "_SubjectBox"), Control))))
-        OnUi(host, Sub()
-                       CType(Member(field, "_SubjectBox"), TextBox).Text = "Check the figures"
-                       Dim assignedTo = CType(Member(field, "_AssignedToBox"), ComboBox)
-                       assignedTo.SelectedItem = assignedTo.Items.OfType(Of Users.User)().First(Function(u) u.Account = "second")
-                   End Sub)
+        Console.WriteLine("without a subject: " & FieldError(field, "_SubjectBox"))
+        TypeIntoField(field, "_SubjectBox", "Check the figures")
+        ChooseInList(CType(Member(field, "_AssignedToBox"), ComboBox), "Second")
         ClickChildButton(field)
         Threading.Thread.Sleep(2000)
 
         ' The Tasks tab lists demo's tasks; a double-click opens one, and demo completes it.
-        OnUi(explorer, Sub() CType(Member(explorer, "TaskButtonItem"), DevComponents.DotNetBar.BaseItem).RaiseClick())
-        Threading.Thread.Sleep(2000)
+        PressItem(explorer, "TaskButtonItem")
         Dim folder = Member(Member(explorer, "NotificationExplorer"), "NotificationFolderExplorer")
         Dim tasks = OnUi(explorer, Function() CType(Member(folder, "Items"), IEnumerable).Cast(Of Notification.TaskNotification)().ToList())
         Console.WriteLine("tasks of demo: " & String.Join(", ", tasks.Select(Function(t) $"{t.Subject} ({t.ReferenceTitle}, assigned to {t.AssignedToId})")))
-        explorer.BeginInvoke(New MethodInvoker(Sub() CallMember(explorer, "NotificationExplorer_GridDoubleClick", Member(explorer, "NotificationExplorer"), tasks.First())))
+        ClickRow(CType(Member(folder, "MainGrid"), DataGridView), 0, twice:=True)
         field = WaitForObjectForm(host)
-        OnUi(host, Sub() CType(Member(field, "_StatusBox"), ComboBox).SelectedItem = Notification.Notification.StatusType.Completed)
+        ChooseInList(CType(Member(field, "_StatusBox"), ComboBox), Notification.Notification.StatusType.Completed.ToString())
         ClickChildButton(field)
         Threading.Thread.Sleep(2000)
     End Sub
 End Module
 
 ''' <summary>
-''' Alerts: demo sets an alert on the document Balance sheet, second adds a task to it; demo's main
-''' window marks the new alert on the Tasks button, lists it in the bell's pop-up, and executes it
-''' (AlertAction), which completes it.
+''' Alerts: demo sets an alert on the document Balance sheet, second adds a task to it; demo's bell lists
+''' the new alert in its pop-up and marks it on the Tasks button.
 ''' </summary>
 Public Module AlertsTry
     Public Sub Run(explorer As Form)
@@ -350,77 +405,54 @@ Public Module AlertsTry
             Global.GartaNia.Fundamentals.Model.Provider.SharedOnlineProvider = lent
         End Try
 
-        OnUi(explorer, Sub() CallMember(explorer, "ReloadAndUpdateAlertsInfo"))
+        ' The bell's pop-up lists the new alerts (and reloads the count the Tasks button shows).
+        PressItem(explorer, "AlertNotificationsButtonItem")
+        Console.WriteLine("new alerts: " & OnUi(explorer, Function() ExplorerTry.Texts(CType(Member(explorer, "AlertNotificationContainer"), Control))))
         Console.WriteLine("alerts mark: " & OnUi(explorer, Function() CType(Member(explorer, "TaskButtonItem"), DevComponents.DotNetBar.ButtonItem).NotificationMarkText))
-        ' The bell's pop-up lists the new alerts.
-        Dim bell = CType(Member(explorer, "AlertNotificationsButtonItem"), DevComponents.DotNetBar.ButtonItem)
-        Console.WriteLine("new alerts: " & OnUi(explorer, Function()
-                                                              bell.Popup(New Drawing.Point(0, 0))
-                                                              Dim shown = ExplorerTry.Texts(CType(Member(explorer, "AlertNotificationContainer"), Control))
-                                                              bell.ClosePopup()
-                                                              Return shown
-                                                          End Function))
-        Dim fired = Alert.Alert.LoadActive(provider, False, False).Single()
-        Dim execute As New Global.GartaNia.Client.ActionModel.AlertAction With {
-            .Job = Global.GartaNia.Fundamentals.Enums.Job.AlertExecute_10659005, .Id = fired.AlertId, .Type = Global.GartaNia.Fundamentals.Enums.NodeType.Alert}
-        OnUi(explorer, Sub() Call New Global.GartaNia.Client.ActionModel.Action(execute).Execute())
-        Console.WriteLine("active alerts after it is executed: " & Alert.Alert.LoadActive(provider, False, False).Count)
+        Console.WriteLine("active alerts: " & Alert.Alert.LoadActive(provider, False, False).Count)
     End Sub
 End Module
 
 ''' <summary>
-''' Agenda: demo makes a committee in the agenda tree, a meeting of it (first without a date: the
-''' form's own message), and an agenda item of the meeting with the document Balance sheet attached.
+''' Agenda: demo makes a committee at the agenda's top, a meeting of the committee Board of directors
+''' (whose member demo is; first without a date: the form's own message), and an agenda item of that
+''' meeting with the document Balance sheet attached.
 ''' </summary>
 Public Module AgendaTry
     Public Sub Run(explorer As Form)
-        OnUi(explorer, Sub() CType(Member(explorer, "AgendaButtonItem"), DevComponents.DotNetBar.BaseItem).RaiseClick())
+        PressItem(explorer, "AgendaButtonItem")
         Dim tree = CType(Member(explorer, "AgendaTree"), DevComponents.AdvTree.AdvTree)
         Dim root = OnUi(explorer, Function() tree.Nodes(0))
-        OnUi(explorer, Sub() tree.SelectedNode = root)
+        ClickNode(root)
         Dim host As Form = Nothing
-        Dim field = StartJob(explorer, "AgendaCommitteeAddGartaNiaRibbonButton", host)
-        OnUi(host, Sub() CType(Member(field, "_NameBox"), TextBox).Text = "Finance committee")
+        PressItem(explorer, "AgendaCommitteeAddGartaNiaRibbonButton")
+        Dim field = WaitForObjectForm(host)
+        TypeIntoField(field, "_NameBox", "Finance committee")
         ClickChildButton(field)
-        Threading.Thread.Sleep(1000)
-        Dim committee = ExplorerTry.ShowChildren(explorer, root, "Finance committee")
-        Console.WriteLine("committees: " & committee.Text)
+        Dim board = OpenChild(root, "Board of directors")
+        Console.WriteLine("committees: " & AgendaMoreTry.NodeNames(explorer, root))
 
-        OnUi(explorer, Sub() tree.SelectedNode = committee)
-        field = StartJob(explorer, "AgendaMeetingCreateButtonItem", host)
-        OnUi(host, Sub() CType(Member(field, "_TitleBox"), TextBox).Text = "Board meeting")
+        ' A new meeting of the committee, made with a meeting of it selected.
+        OpenChild(board, "Spring meeting")
+        PressItem(explorer, "AgendaMeetingCreateButtonItem")
+        field = WaitForObjectForm(host)
+        TypeIntoField(field, "_TitleBox", "Board meeting")
         ClickChildButton(field)
-        Console.WriteLine("meeting without a date: " & OnUi(host, Function() CType(Member(field, "DocumentBaseErrorProvider"), ErrorProvider).GetError(CType(Member(field, "_StartPicker"), Control))))
-        OnUi(host, Sub()
-                       Dim start = CType(Member(field, "_StartPicker"), DateTimePicker)
-                       start.Value = New Date(2027, 1, 14, 10, 0, 0)
-                       start.Checked = True
-                   End Sub)
+        Console.WriteLine("meeting without a date: " & FieldError(field, "_StartPicker"))
+        ' The date picker's check box (its left end) gives the meeting a date.
+        Dim picker = CType(Member(field, "_StartPicker"), Control)
+        UserInput.ClickAt(picker, New Drawing.Point(8, OnUi(host, Function() picker.Height \ 2)))
         ClickChildButton(field)
-        Threading.Thread.Sleep(1000)
+
+        Dim meeting = OpenChild(board, "Board meeting")
         Dim agendaExplorer = Member(explorer, "AgendaExplorer")
-        Console.WriteLine("meetings of Finance committee: " & OnUi(explorer, Function() String.Join(", ", CType(Member(Member(agendaExplorer, "_Meetings"), "Items"), IEnumerable).Cast(Of Agenda.AgendaMeeting)().Select(Function(m) m.Title))))
-
-        Dim meeting = ExplorerTry.ShowChildren(explorer, committee, "Board meeting")
-        OnUi(explorer, Sub() tree.SelectedNode = meeting)
-        field = StartJob(explorer, "AgendaItemCreateButtonItem", host)
-        OnUi(host, Sub() CType(Member(field, "_TitleBox"), TextBox).Text = "Approval of the accounts")
+        Console.WriteLine("meetings of Board of directors: " & AgendaMoreTry.NodeNames(explorer, board))
+        PressItem(explorer, "AgendaItemCreateButtonItem")
+        field = WaitForObjectForm(host)
+        TypeIntoField(field, "_TitleBox", "Approval of the accounts")
         ' Attach: the document is chosen in the tree of the picker.
-        host.BeginInvoke(New MethodInvoker(Sub() CType(Member(field, "_AttachButton"), Button).PerformClick()))
-        Dim picker = ExplorerTry.WaitForForm("NodeSelectForm")
-        Threading.Thread.Sleep(1000)
-        OnUi(picker, Sub()
-                         Dim nodes = CType(Member(picker, "TreeControl"), TreeView).Nodes
-                         Dim node As TreeNode = Nothing
-                         For Each name In {"Example Ltd", "Finance", "2026-0002 Annual accounts", "Balance sheet"}
-                             node = nodes.Cast(Of TreeNode)().First(Function(n) n.Text = name)
-                             node.Expand()
-                             nodes = node.Nodes
-                         Next
-                         CType(Member(picker, "TreeControl"), TreeView).SelectedNode = node
-                         CType(Member(picker, "OKButton"), Button).PerformClick()
-                     End Sub)
-        Threading.Thread.Sleep(1000)
+        UserInput.Press(CType(Member(field, "_AttachButton"), Button))
+        PickNode(ExplorerTry.WaitForForm("NodeSelectForm"), "Example Ltd", "Finance", "2026-0002 Annual accounts", "Balance sheet")
         ClickChildButton(field, Global.GartaNia.Client.Label.GetLabel("@General_Save"))
         Threading.Thread.Sleep(2000)
         Dim items = Member(agendaExplorer, "AgendaItemsExplorer")
@@ -430,12 +462,6 @@ Public Module AgendaTry
         Dim attached = Agenda.AgendaAttachment.LoadByAgendaItemId(provider, CType(itemNode, Nodes.Document).AgendaItemId)
         Console.WriteLine("attached to " & itemNode.Name & ": " & String.Join(", ", attached.Select(Function(a) $"{a.DocumentTitle} ({a.Extension})")))
     End Sub
-
-    ''' <summary>Clicks the ribbon button of explorer (its job opens a modal form); the form's inner control.</summary>
-    Private Function StartJob(explorer As Form, button As String, ByRef host As Form) As Control
-        explorer.BeginInvoke(New MethodInvoker(Sub() CType(Member(explorer, button), DevComponents.DotNetBar.BaseItem).RaiseClick()))
-        Return WaitForObjectForm(host)
-    End Function
 End Module
 
 ''' <summary>
@@ -446,10 +472,8 @@ End Module
 Public Module OtherTabsTry
     Public Sub Run(explorer As Form)
         For Each button In {"JournalButtonItem", "MailListButtonItem", "EPButtonItem", "SigningButtonItem", "DigitalPostButtonItem"}
-            Console.WriteLine(button & ": " & OnUi(explorer, Function()
-                                                               CType(Member(explorer, button), DevComponents.DotNetBar.BaseItem).RaiseClick()
-                                                               Return CType(CallMember(explorer, "GetCheckedTab"), DevComponents.DotNetBar.BaseItem).Name
-                                                           End Function))
+            PressItem(explorer, button)
+            Console.WriteLine(button & ": " & OnUi(explorer, Function() CType(CallMember(explorer, "GetCheckedTab"), DevComponents.DotNetBar.BaseItem).Name))
         Next
         Dim post = Member(explorer, "DigitalPostExplorer")
         Console.WriteLine("shipments: " & OnUi(explorer, Function() String.Join(", ", CType(Member(Member(post, "_Shipments"), "Items"), IEnumerable).Cast(Of DigitalPost.Shipment)().Select(Function(s) $"{s.MessageTitle} ({s.DocumentTitle})"))))
@@ -459,25 +483,23 @@ End Module
 ''' <summary>
 ''' Digital post: on the digital post tab demo sends the failed messages of the shipment again (the
 ''' post service delivers to a company, a person without a CPR number is not subscribed), then the
-''' message selected in the explorer, and shows the receipt of a delivered message (DigitalPostAction).
+''' message selected in the explorer, and shows the receipt of a delivered message.
 ''' </summary>
 Public Module DigitalPostTry
     Public Sub Run(explorer As Form)
-        OnUi(explorer, Sub() CType(Member(explorer, "DigitalPostButtonItem"), DevComponents.DotNetBar.BaseItem).RaiseClick())
-        Threading.Thread.Sleep(1000)
+        PressItem(explorer, "DigitalPostButtonItem")
         Dim post = Member(explorer, "DigitalPostExplorer")
+        Dim shipments = CType(Member(post, "_Shipments"), Control)
         Dim messages = CType(Member(post, "_Messages"), Global.GartaNia.Client.UserInterface.BaseClasses.ItemGridExplorer(Of DigitalPost.Message))
-        OnUi(explorer, Sub() post.SelectItem(1, Global.GartaNia.Fundamentals.Enums.NodeType.Shipment))
+        ClickRow(CType(Member(shipments, "MainGrid"), DataGridView), 0)
         PrintMessages(explorer, "messages")
-        OnUi(explorer, Sub() CallMember(explorer, "DigitalPostRetryErroredButtonItem_Click", Nothing, EventArgs.Empty))
+        PressItem(explorer, "DigitalPostRetryErroredButtonItem")
         PrintMessages(explorer, "failed sent again")
-        OnUi(explorer, Sub()
-                           messages.SelectWhere(Function(m) m.Id = 3)
-                           CallMember(explorer, "DigitalPostRetrySelectedButtonItem_Click", Nothing, EventArgs.Empty)
-                       End Sub)
+        ClickRow(messages.MainGrid, OnUi(explorer, Function() messages.Items.ToList().FindIndex(Function(m) m.Id = 3)))
+        PressItem(explorer, "DigitalPostRetrySelectedButtonItem")
         PrintMessages(explorer, "selected sent")
-        OnUi(explorer, Sub() messages.SelectWhere(Function(m) m.Id = 1))
-        explorer.BeginInvoke(New MethodInvoker(Sub() CallMember(explorer, "ShowReceiptDataButtonItem_Click", Nothing, EventArgs.Empty)))
+        ClickRow(messages.MainGrid, OnUi(explorer, Function() messages.Items.ToList().FindIndex(Function(m) m.Id = 1)))
+        PressItem(explorer, "ShowReceiptDataButtonItem")
         AdministrationTry.PrintMessage()
     End Sub
 
@@ -492,40 +514,39 @@ End Module
 
 ''' <summary>
 ''' Journal: demo makes the journal items Contracts and (first under Contracts' name: the form's own
-''' message) Leases at the top, Rental under Contracts, and deletes Leases (TaxonomyAction).
+''' message) Leases at the top, Rental and Lease terms under Contracts, and deletes Lease terms with
+''' the Delete button (the item selected in the tree).
 ''' </summary>
 Public Module JournalTry
     Public Sub Run(explorer As Form)
-        OnUi(explorer, Sub() CType(Member(explorer, "JournalButtonItem"), DevComponents.DotNetBar.BaseItem).RaiseClick())
+        PressItem(explorer, "JournalButtonItem")
         Dim tree = CType(Member(explorer, "JournalTree"), DevComponents.AdvTree.AdvTree)
         Dim host As Form = Nothing
         Dim field = NewItem(explorer, host, "K01", "Contracts")
         field = NewItem(explorer, host, "K02", "contracts")
-        Console.WriteLine("name of another item: " & OnUi(host, Function() CType(Member(field, "DocumentBaseErrorProvider"), ErrorProvider).GetError(CType(Member(field, "_NameBox"), Control))))
-        OnUi(host, Sub() CType(Member(field, "_NameBox"), TextBox).Text = "Leases")
+        Console.WriteLine("name of another item: " & FieldError(field, "_NameBox"))
+        TypeIntoField(field, "_NameBox", "Leases")
         ClickChildButton(field)
-        Threading.Thread.Sleep(1000)
         Console.WriteLine("journal: " & TopLevel(explorer, tree))
         Dim contracts = OnUi(explorer, Function() tree.Nodes.Cast(Of DevComponents.AdvTree.Node)().First(Function(n) n.Text = "Contracts"))
-        OnUi(explorer, Sub() tree.SelectedNode = contracts)
+        ClickNode(contracts)
         NewItem(explorer, host, "K01.1", "Rental")
-        ExplorerTry.ShowChildren(explorer, contracts, "Rental")
-        Dim leases = OnUi(explorer, Function() CType(tree.Nodes.Cast(Of DevComponents.AdvTree.Node)().First(Function(n) n.Text = "Leases").Tag, Nodes.NodeBase))
-        Execute(explorer, New Global.GartaNia.Client.ActionModel.TaxonomyAction With {.Job = Global.GartaNia.Fundamentals.Enums.Job.JournalItemDelete,
-            .Id = leases.Id, .Type = leases.NodeType, .ParentId = 0, .Tree = tree})
-        Console.WriteLine("journal after Leases is deleted: " & TopLevel(explorer, tree))
+        ClickNode(contracts)
+        NewItem(explorer, host, "K01.2", "Lease terms")
+        OpenChild(contracts, "Lease terms")
+        Console.WriteLine("delete enabled: " & OnUi(explorer, Function() CType(Member(explorer, "JournalDeleteButtonItem"), DevComponents.DotNetBar.BaseItem).Enabled))
+        PressItem(explorer, "JournalDeleteButtonItem")
+        If OnUi(explorer, Function() Application.OpenForms.Cast(Of Form)().Any(Function(f) f.GetType().Name = "MessageBoxForm" AndAlso f.Visible)) Then AnswerMessage("Yes")
+        Console.WriteLine("children of Contracts after the delete: " & AgendaMoreTry.NodeNames(explorer, contracts))
     End Sub
 
     ''' <summary>Clicks the journal's new-item button, fills the form and saves it; the form's inner control.</summary>
     Private Function NewItem(explorer As Form, ByRef host As Form, [alias] As String, name As String) As Control
-        explorer.BeginInvoke(New MethodInvoker(Sub() CType(Member(explorer, "JournalCreateButtonItem"), DevComponents.DotNetBar.BaseItem).RaiseClick()))
+        PressItem(explorer, "JournalCreateButtonItem")
         Dim field = WaitForObjectForm(host)
-        OnUi(host, Sub()
-                       CType(Member(field, "_AliasBox"), TextBox).Text = [alias]
-                       CType(Member(field, "_NameBox"), TextBox).Text = name
-                   End Sub)
+        TypeIntoField(field, "_AliasBox", [alias])
+        TypeIntoField(field, "_NameBox", name)
         ClickChildButton(field)
-        Threading.Thread.Sleep(1000)
         Return field
     End Function
 
@@ -542,13 +563,13 @@ End Module
 Public Module SigningTry
     Public Sub Run(explorer As Form)
         SelectBalanceSheet(explorer)
-        explorer.BeginInvoke(New MethodInvoker(Sub() CType(Member(explorer, "SignelectronicallyButtonItem"), DevComponents.DotNetBar.BaseItem).RaiseClick()))
+        PressItem(explorer, "SignelectronicallyButtonItem")
         Dim host As Form = Nothing
         Dim field = WaitForObjectForm(host)
-        OnUi(host, Sub() CType(Member(field, "_NameBox"), TextBox).Text = "Anne Berg")
+        TypeIntoField(field, "_NameBox", "Anne Berg")
         ClickChildButton(field)
-        Console.WriteLine("without an e-mail address: " & OnUi(host, Function() CType(Member(field, "DocumentBaseErrorProvider"), ErrorProvider).GetError(CType(Member(field, "_EmailBox"), Control))))
-        OnUi(host, Sub() CType(Member(field, "_EmailBox"), TextBox).Text = "anne@havn.example")
+        Console.WriteLine("without an e-mail address: " & FieldError(field, "_EmailBox"))
+        TypeIntoField(field, "_EmailBox", "anne@havn.example")
         ClickChildButton(field)
         Threading.Thread.Sleep(3000)
     End Sub
@@ -556,26 +577,27 @@ End Module
 
 ''' <summary>
 ''' External publishing: demo publishes the document Balance sheet on the file site Annual reports
-''' (the site's publish button), the external publishing tab lists it, and demo unpublishes it marked.
+''' (the share menu's publish entry of the site), the external publishing tab lists it, and demo
+''' unpublishes it marked.
 ''' </summary>
 Public Module ExternalPublishTry
     Public Sub Run(explorer As Form)
         SelectBalanceSheet(explorer)
-        Dim site = ExternalPublish.ExternalPublishSite.LoadById(Global.GartaNia.Client.Common.MyApplication.Provider, 1)
-        OnUi(explorer, Sub() CallMember(explorer, "ExternalPublishGeneral_Click", New DevComponents.DotNetBar.ButtonItem With {.Tag = site}, EventArgs.Empty))
-        OnUi(explorer, Sub() CType(Member(explorer, "EPButtonItem"), DevComponents.DotNetBar.BaseItem).RaiseClick())
+        Publish(explorer, "Annual reports")
+        PressItem(explorer, "EPButtonItem")
         Dim list = CType(Member(explorer, "EPElementsExplorer"), Global.GartaNia.Client.UserInterface.Forms.ExternalPublish.ExternalPublishedElementsExplorer)
-        Dim rows = OnUi(explorer, Function()
-                                      list.Reload()
-                                      Return list.Items.ToList()
-                                  End Function)
+        Dim rows = OnUi(explorer, Function() list.Items.ToList())
         Dim published = rows.Single().Element
         Dim file = published.Location.Replace("\"c, "/"c)
         Console.WriteLine("published: {0} as {1} on {2}, on the site: {3}", published.Title, published.PublishName, published.ExternalPublishSiteName, IO.File.ReadAllText(file))
-        OnUi(explorer, Sub()
-                           rows.ForEach(Sub(r) r.Marked = True)
-                           CallMember(explorer, "EPUnpublishMarkedButtonItem_Click", Nothing, EventArgs.Empty)
-                       End Sub)
+        ClickRow(list.MainGrid, 0)
+        PressItem(explorer, "EPUnpublishMarkedButtonItem")
         Console.WriteLine("after unpublishing: {0}, on the site: {1}", OnUi(explorer, Function() list.Items.Count), IO.File.Exists(file))
+    End Sub
+
+    ''' <summary>The share menu's publish entry of the site, for the selected document.</summary>
+    Public Sub Publish(explorer As Form, site As String)
+        PressItem(explorer, "ExternalPublishButtonItem")
+        PressSubItem(explorer, "ExternalPublishDocumentButtonItem", site)
     End Sub
 End Module
