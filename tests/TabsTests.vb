@@ -320,8 +320,8 @@ Public Module TabsTry
     ''' <summary>The settings that lead 044 to the signing service (url, account 42, apiKey) in the data: the service of the test's own port.</summary>
     Public Sub PointAtSigningService(data As String, signingUrl As String, apiKey As Guid)
         Dim document = XDocument.Load(data)
-        For Each setting In {({"607", signingUrl}), ({"2718", "42"}), ({"2719", apiKey.ToString()})}
-            document.Root.Element("settings").Elements("Value").Single(Function(v) v.Attribute("setting").Value = setting(0)).SetAttributeValue("value", setting(1))
+        For Each pair In {({"607", signingUrl}), ({"2718", "42"}), ({"2719", apiKey.ToString()})}
+            document.Root.Element("settings").Elements("Value").Single(Function(v) v.Attribute("setting").Value = pair(0)).SetAttributeValue("value", pair(1))
         Next
         document.Save(data)
     End Sub
