@@ -25,6 +25,17 @@ Namespace Global.GartaNia.Client.UI.GartaniaTreeView
             Me.CrumbBar = crumbBar
         End Sub
 
+        ''' <summary>
+        ''' The tree has the focus of its window: it is focused, or it is where its window keeps the focus while the
+        ''' window is not active again after a dialog closed (a click on the tree puts it there, as Windows gives it back).
+        ''' </summary>
+        Public Overrides ReadOnly Property Focused As Boolean
+            Get
+                Dim window As System.Windows.Forms.Form = FindForm()
+                Return MyBase.Focused OrElse (window IsNot Nothing AndAlso window.ActiveControl Is Me)
+            End Get
+        End Property
+
         ''' <summary>The path bar that shows the path of the selected node.</summary>
         Public Property CrumbBar As DevComponents.DotNetBar.CrumbBar
 
