@@ -25,7 +25,10 @@ Public Module ScreenSteps
     Public Function ExpandNode(node As DevComponents.AdvTree.Node) As List(Of DevComponents.AdvTree.Node)
         ClickNode(node)
         If Not OnUi(node.TreeControl, Function() node.Expanded) Then UserInput.Keys("Right")
-        Threading.Thread.Sleep(1000)
+        For wait = 1 To 10
+            Threading.Thread.Sleep(500)
+            If OnUi(node.TreeControl, Function() node.Expanded AndAlso Not node.Nodes.Cast(Of DevComponents.AdvTree.Node)().Any(Function(n) n.Name = "__dummy__")) Then Exit For
+        Next
         Return OnUi(node.TreeControl, Function() node.Nodes.Cast(Of DevComponents.AdvTree.Node)().ToList())
     End Function
 

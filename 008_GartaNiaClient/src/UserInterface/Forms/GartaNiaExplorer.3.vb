@@ -54,7 +54,7 @@ Partial Public Class GartaNiaExplorer
             Select Case tmpNodeBase.NodeType
 
                 Case NodeType.VirtualNode
-                    If CType(tmpNodeBase, VirtualNode).VirtualNodeType = VirtualNodeType.DorterexCommonAgendaRoot Then
+                    If CType(tmpNodeBase, VirtualNode).VirtualNodeType = VirtualNodeType.Agenda Then
                         EnableButtonsForRoot()
                     End If
 
@@ -132,10 +132,10 @@ Partial Public Class GartaNiaExplorer
             Select Case treeNode.NodeType
 
                 Case NodeType.AgendaFolder, NodeType.VirtualNode
-                    ' Of the virtual nodes, only DorterexCommonAgendaRoot allows adding. Any other
+                    ' Of the virtual nodes, only the agenda root (Agenda, the root LoadTreeRoot makes) allows adding. Any other
                     ' virtual node leaves both add buttons disabled.
                     If treeNode.NodeType = NodeType.AgendaFolder Or (treeNode.NodeType = NodeType.VirtualNode AndAlso
-                            CType(treeNode, VirtualNode).VirtualNodeType = VirtualNodeType.DorterexCommonAgendaRoot) Then
+                            CType(treeNode, VirtualNode).VirtualNodeType = VirtualNodeType.Agenda) Then
 
                         AgendaFolderAddGartaNiaRibbonButton.Enabled = HasAgendaAdminPermission()
                         AgendaCommitteeAddGartaNiaRibbonButton.Enabled = HasAgendaAdminPermission()
