@@ -4,7 +4,7 @@ Imports System.Windows.Forms
 ''' <summary>
 ''' The steps a user takes on the client's screen that the address book, tab and administration jobs
 ''' share, each done through UserInput: a tree node clicked (scrolled into view first, as the user
-''' scrolls to it) and expanded with the Right key, a grid row clicked, a button pressed by its text, a
+''' scrolls to it) and expanded with its plus sign, a grid row clicked, a button pressed by its text, a
 ''' message box read and answered.
 ''' </summary>
 Public Module ScreenSteps
@@ -21,10 +21,13 @@ Public Module ScreenSteps
         Threading.Thread.Sleep(1000)
     End Sub
 
-    ''' <summary>Clicks the node and expands it with the Right key; its children once loaded.</summary>
+    ''' <summary>Clicks the node and expands it with a click on its plus sign (left of its text); its children once loaded.</summary>
     Public Function ExpandNode(node As DevComponents.AdvTree.Node) As List(Of DevComponents.AdvTree.Node)
         ClickNode(node)
-        If Not OnUi(node.TreeControl, Function() node.Expanded) Then UserInput.Keys("Right")
+        If Not OnUi(node.TreeControl, Function() node.Expanded) Then
+            Dim tree As Control = node.TreeControl
+            UserInput.ClickAt(tree, OnUi(tree, Function() New Point(Math.Max(2, node.Bounds.X - 29), node.Bounds.Y + node.Bounds.Height \ 2)))
+        End If
         For wait = 1 To 10
             Threading.Thread.Sleep(500)
             If OnUi(node.TreeControl, Function() node.Expanded AndAlso Not node.Nodes.Cast(Of DevComponents.AdvTree.Node)().Any(Function(n) n.Name = "__dummy__")) Then Exit For

@@ -192,19 +192,24 @@ Public Module AgendaMoreTry
 End Module
 
 ''' <summary>
-''' Agenda stages: with a new meeting selected in the tree (the list of its agenda items clicked) demo
+''' Agenda stages: with a new meeting selected in the tree (its agenda item clicked in the list) demo
 ''' locks its agenda, unlocks it, locks it again, starts the meeting and ends it, each with the button
 ''' the meeting's status gives that job.
 ''' </summary>
 Public Module AgendaStagesTry
     Public Sub Run(explorer As Form)
         Dim meetingId As Integer
-        Dim tree = OpenMeeting(explorer, "Board meeting", meetingId)
-        OpenChild(OnUi(explorer, Function() tree.SelectedNode), "Board meeting")
-        Dim items = CType(Member(Member(Member(explorer, "AgendaExplorer"), "AgendaItemsExplorer"), "OUTreeExplorerDataGridView"), Control)
-        UserInput.ClickAt(items, New Drawing.Point(40, OnUi(explorer, Function() items.Height - 10)))
-        Threading.Thread.Sleep(1000)
         Dim provider = Global.GartaNia.Client.Common.MyApplication.Provider
+        Dim tree = OpenMeeting(explorer, "Board meeting", meetingId)
+        ' The meeting's agenda item, made through 009's model.
+        Dim item = Agenda.AgendaItem.Create(provider)
+        item.MeetingId = meetingId
+        item.CommitteeId = 40
+        item.AgendaItemType = Global.GartaNia.Fundamentals.Enums.AgendaItemType.MainAgenda
+        item.Title = "Approval of the accounts"
+        Agenda.AgendaItem.Save(provider, item, False)
+        OpenChild(OnUi(explorer, Function() tree.SelectedNode), "Board meeting")
+        ClickRow(CType(Member(Member(Member(explorer, "AgendaExplorer"), "AgendaItemsExplorer"), "OUTreeExplorerDataGridView"), DataGridView), 0)
         Dim stages As New List(Of String)
         For Each button In {"AgendaLockAgendaButtonItem", "AgendaUnlockAgendaGartaNiaRibbonButton", "AgendaLockAgendaButtonItem", "AgendaStartMeetingButtonItem", "AgendaStartMeetingButtonItem"}
             PressItem(explorer, button)

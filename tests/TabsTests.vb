@@ -444,6 +444,9 @@ Public Module AgendaTry
         UserInput.ClickAt(picker, New Drawing.Point(8, OnUi(host, Function() picker.Height \ 2)))
         ClickChildButton(field)
 
+        ' The committee's meetings shown anew (its Refresh button), the new one selected.
+        ClickNode(board)
+        PressItem(explorer, "AgendaFunctionsRefreshButtonItem")
         Dim meeting = OpenChild(board, "Board meeting")
         Dim agendaExplorer = Member(explorer, "AgendaExplorer")
         Console.WriteLine("meetings of Board of directors: " & AgendaMoreTry.NodeNames(explorer, board))

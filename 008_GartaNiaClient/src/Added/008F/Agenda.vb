@@ -27,10 +27,11 @@ Namespace ActionModel
                     field = New UserInterface.Agenda.CommitteeEditField(committee)
                     title = Client.Label.GetLabel("@Agenda_NewCommittee")
                 Case Fundamentals.Enums.Job.CMD_CREATE_MEETING
+                    ' The ribbon offers the new meeting with a meeting of the committee selected (GartaNiaExplorer.3.vb): its committee is the meeting's parent (ParentId).
                     Dim committeeNode As Fundamentals.Model.Nodes.NodeBase = TryCast(Tree, UI.GartaniaTreeView.AgendaTree)?.SelectedNodeBase
-                    If committeeNode Is Nothing OrElse committeeNode.NodeType <> Fundamentals.Enums.NodeType.AgendaCommittee Then Return DialogResult.Cancel
+                    If committeeNode Is Nothing OrElse (committeeNode.NodeType <> Fundamentals.Enums.NodeType.AgendaCommittee AndAlso committeeNode.NodeType <> Fundamentals.Enums.NodeType.AgendaMeeting) Then Return DialogResult.Cancel
                     Dim meeting As Fundamentals.Model.Agenda.AgendaMeeting = Fundamentals.Model.Agenda.AgendaMeeting.Create(provider)
-                    meeting.AgendaCommitteeId = committeeNode.Id
+                    meeting.AgendaCommitteeId = If(committeeNode.NodeType = Fundamentals.Enums.NodeType.AgendaMeeting, committeeNode.Parent, committeeNode.Id)
                     meeting.Status = Fundamentals.Model.Agenda.AgendaMeetingStatus.MeetingCreated
                     field = New UserInterface.Agenda.AgendaMeetingEditField(meeting)
                     title = Client.Label.GetLabel("@Agenda_NewMeeting")
