@@ -22,7 +22,10 @@ Namespace UserInterface
             Controls.Add(_Meetings)
             AddHandler AgendaItemsExplorer.GridSelectionChanged, Sub(sender As Object, item As OU.OUItem, node As DevComponents.AdvTree.Node) RaiseEvent SelectionChanged(Me, EventArgs.Empty)
             AddHandler AgendaItemsExplorer.OUGridDoubleClick, Sub(item As OU.OUItem) RaiseEvent SelectionDblClicked(AgendaItemsExplorer, EventArgs.Empty)
-            AddHandler _Meetings.MainGrid.SelectionChanged, Sub(sender As Object, e As EventArgs) RaiseEvent SelectionChanged(Me, EventArgs.Empty)
+            ' A click selects the row before the list takes the focus, or clicks the row already selected: the change is told once
+            ' the click is done, and when the list takes the focus.
+            AddHandler _Meetings.MainGrid.SelectionChanged, Sub(sender As Object, e As EventArgs) BeginInvoke(New MethodInvoker(Sub() RaiseEvent SelectionChanged(Me, EventArgs.Empty)))
+            AddHandler _Meetings.MainGrid.Enter, Sub(sender As Object, e As EventArgs) BeginInvoke(New MethodInvoker(Sub() RaiseEvent SelectionChanged(Me, EventArgs.Empty)))
             AddHandler _Meetings.MainGrid.CellDoubleClick, Sub(sender As Object, e As DataGridViewCellEventArgs) If e.RowIndex >= 0 Then RaiseEvent SelectionDblClicked(_Meetings, EventArgs.Empty)
         End Sub
 

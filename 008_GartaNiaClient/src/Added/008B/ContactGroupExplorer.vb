@@ -106,6 +106,12 @@ Namespace UserInterface.Contact
                                                           If e.RowIndex >= 0 AndAlso TypeOf SelectedObject Is ContactItem Then RaiseEvent GridDoubleClick(DirectCast(SelectedObject, ContactItem), _ContactTree?.SelectedNode)
                                                       End Sub
             AddHandler ItemsGridView.GotFocus, Sub(sender As Object, e As EventArgs) CurrentTypeOfFocus = ExplorerSelectionInfo.TypeOfFocus.MainGrid
+            ' A click selects the row before the grid takes the focus, or clicks the row already selected: the ribbon follows the
+            ' grid's row again once the grid has the focus and the click is done.
+            AddHandler ItemsGridView.Enter, Sub(sender As Object, e As EventArgs)
+                                                CurrentTypeOfFocus = ExplorerSelectionInfo.TypeOfFocus.MainGrid
+                                                BeginInvoke(New MethodInvoker(AddressOf OnItemsSelectionChanged))
+                                            End Sub
             AddHandler RootItemsGridView.GotFocus, Sub(sender As Object, e As EventArgs) CurrentTypeOfFocus = ExplorerSelectionInfo.TypeOfFocus.LeftList
             AddHandler RootItemsGridView.SelectionChanged, Sub(sender As Object, e As EventArgs)
                                                                If CanGenerateEvent Then RaiseEvent SelectionChanged("RootItemsGridView")
