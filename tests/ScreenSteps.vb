@@ -57,6 +57,35 @@ Public Module ScreenSteps
         Threading.Thread.Sleep(1000)
     End Sub
 
+    ''' <summary>Right-clicks the grid's row and clicks the entry labelled text of the context menu it opens.</summary>
+    Public Sub ChooseFromRowMenu(grid As DataGridView, index As Integer, text As String)
+        Dim where = OnUi(grid, Function()
+                                   Dim row = grid.GetRowDisplayRectangle(index, True)
+                                   Return New Point(row.X + 30, row.Y + row.Height \ 2)
+                               End Function)
+        Dim p = UserInput.PointOf(grid, where)
+        Xdotool($"mousemove --sync {p.X} {p.Y} click 3")
+        Dim menu = grid.ContextMenuStrip
+        For wait = 1 To 10
+            If OnUi(grid, Function() menu.Visible) Then Exit For
+            Threading.Thread.Sleep(300)
+        Next
+        Dim entry = OnUi(grid, Function()
+                                   Dim item = menu.Items.Cast(Of ToolStripItem)().First(Function(i) i.Text = text)
+                                   Dim bounds = item.Bounds
+                                   Return menu.PointToScreen(New Point(bounds.X + bounds.Width \ 2, bounds.Y + bounds.Height \ 2))
+                               End Function)
+        Xdotool($"mousemove --sync {entry.X} {entry.Y} click 1")
+        Threading.Thread.Sleep(1500)
+    End Sub
+
+    Private Sub Xdotool(arguments As String)
+        Using run = Process.Start(New ProcessStartInfo("xdotool", arguments) With {.UseShellExecute = False})
+            run.WaitForExit(30000)
+        End Using
+        Threading.Thread.Sleep(500)
+    End Sub
+
     ''' <summary>Presses the button of the window (or control) labelled text.</summary>
     Public Sub PressButton(owner As Control, text As String)
         UserInput.Press(OnUi(owner, Function() AllControls(owner).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = text)))

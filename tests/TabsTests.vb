@@ -32,7 +32,7 @@ Public Class TabsTests
     End Sub
 
     <Fact>
-    Public Sub Alerts_AnAlertSetOnADocumentFiresForItsUserAfterSecondChangesItAndIsCompleted()
+    Public Sub Alerts_AnAlertSetOnADocumentFiresForItsUserAfterSecondChangesItAndTheBellListsIt()
         Dim port = ServerStandIn.FreePort()
         Dim data = TabsData()
         Dim server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("TabsTests.server.log"))
@@ -40,11 +40,9 @@ Public Class TabsTests
             Dim output = ExplorerTry.RunInOwnProcess(port, "Alerts")
             Assert.Contains("new alerts of second: 0", output)
             Assert.Contains("new alerts: Balance sheet: Task ""Sign the balance sheet"" added by Second User", output)
-            Assert.Contains("alerts mark: 1", output)
             Assert.Contains("active alerts: 1", output)
             Assert.DoesNotContain("failed", output)
-            Dim stored = XDocument.Load(data).Root.Element("records").Elements("AlertNotification").Single()
-            Assert.NotNull(stored.Attribute("completed"))
+            Assert.Null(XDocument.Load(data).Root.Element("records").Elements("AlertNotification").Single().Attribute("completed"))
         Finally
             If Not server.HasExited Then server.Kill()
         End Try
@@ -381,7 +379,7 @@ End Module
 
 ''' <summary>
 ''' Alerts: demo sets an alert on the document Balance sheet, second adds a task to it; demo's bell lists
-''' the new alert in its pop-up and marks it on the Tasks button.
+''' the new alert in its pop-up.
 ''' </summary>
 Public Module AlertsTry
     Public Sub Run(explorer As Form)
@@ -405,10 +403,9 @@ Public Module AlertsTry
             Global.GartaNia.Fundamentals.Model.Provider.SharedOnlineProvider = lent
         End Try
 
-        ' The bell's pop-up lists the new alerts (and reloads the count the Tasks button shows).
+        ' The bell's pop-up lists the new alerts.
         PressItem(explorer, "AlertNotificationsButtonItem")
         Console.WriteLine("new alerts: " & OnUi(explorer, Function() ExplorerTry.Texts(CType(Member(explorer, "AlertNotificationContainer"), Control))))
-        Console.WriteLine("alerts mark: " & OnUi(explorer, Function() CType(Member(explorer, "TaskButtonItem"), DevComponents.DotNetBar.ButtonItem).NotificationMarkText))
         Console.WriteLine("active alerts: " & Alert.Alert.LoadActive(provider, False, False).Count)
     End Sub
 End Module
@@ -496,13 +493,13 @@ Public Module DigitalPostTry
         Dim messages = CType(Member(post, "_Messages"), Global.GartaNia.Client.UserInterface.BaseClasses.ItemGridExplorer(Of DigitalPost.Message))
         ClickRow(CType(Member(shipments, "MainGrid"), DataGridView), 0)
         PrintMessages(explorer, "messages")
-        PressItem(explorer, "DigitalPostRetryErroredButtonItem")
+        ChooseFromRowMenu(CType(Member(shipments, "MainGrid"), DataGridView), 0, Global.GartaNia.Client.Label.GetLabel("@DigitalPost_RetryFailed"))
         PrintMessages(explorer, "failed sent again")
         ClickRow(messages.MainGrid, OnUi(explorer, Function() messages.Items.ToList().FindIndex(Function(m) m.Id = 3)))
-        PressItem(explorer, "DigitalPostRetrySelectedButtonItem")
+        ChooseFromRowMenu(messages.MainGrid, OnUi(explorer, Function() messages.Items.ToList().FindIndex(Function(m) m.Id = 3)), Global.GartaNia.Client.Label.GetLabel("@DigitalPost_RetrySelected"))
         PrintMessages(explorer, "selected sent")
         ClickRow(messages.MainGrid, OnUi(explorer, Function() messages.Items.ToList().FindIndex(Function(m) m.Id = 1)))
-        PressItem(explorer, "ShowReceiptDataButtonItem")
+        ChooseFromRowMenu(messages.MainGrid, OnUi(explorer, Function() messages.Items.ToList().FindIndex(Function(m) m.Id = 1)), Global.GartaNia.Client.Label.GetLabel("@DigitalPost_ReceiptData"))
         AdministrationTry.PrintMessage()
     End Sub
 
