@@ -53,10 +53,10 @@ Public Module FormsTry
         ' The form made the default of its type, then deleted, with the forms explorer's buttons (its
         ' row clicked in the grid), the user confirming.
         ClickRow(grid, 0)
-        UserInput.Press(CType(Member(form, "SetAsDefaultButtonItem"), DevComponents.DotNetBar.ButtonItem))
+        PressShown(form, CType(Member(form, "SetAsDefaultButtonItem"), DevComponents.DotNetBar.ButtonItem))
         Threading.Thread.Sleep(1500)
         Console.WriteLine("default: " & Global.GartaNia.Fundamentals.Model.MetaForms.Form.LoadById(Global.GartaNia.Client.Common.MyApplication.Provider, 1).IsDefault)
-        UserInput.Press(CType(Member(form, "DeleteButtonItem"), DevComponents.DotNetBar.ButtonItem))
+        PressShown(form, CType(Member(form, "DeleteButtonItem"), DevComponents.DotNetBar.ButtonItem))
         Console.WriteLine("confirm: " & AnswerMessage("Yes").Split({": "}, 2, StringSplitOptions.None)(1))
         Threading.Thread.Sleep(2000)
 

@@ -26,7 +26,15 @@ Public Module ScreenSteps
         ClickNode(node)
         If Not OnUi(node.TreeControl, Function() node.Expanded) Then
             Dim tree As Control = node.TreeControl
-            UserInput.ClickAt(tree, OnUi(tree, Function() New Point(Math.Max(2, node.Bounds.X - 29), node.Bounds.Y + node.Bounds.Height \ 2)))
+            UserInput.ClickAt(tree, OnUi(tree, Function()
+                                                   Dim level = 0
+                                                   Dim parent = node.Parent
+                                                   While parent IsNot Nothing
+                                                       level += 1
+                                                       parent = parent.Parent
+                                                   End While
+                                                   Return New Point(9 + level * CType(tree, TreeView).Indent, node.Bounds.Y + node.Bounds.Height \ 2)
+                                               End Function))
         End If
         For wait = 1 To 10
             Threading.Thread.Sleep(500)

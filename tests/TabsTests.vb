@@ -189,9 +189,19 @@ Public Module TabsTry
         Return data
     End Function
 
-    ''' <summary>Clicks the main window's ribbon, navigation or menu item of that name.</summary>
+    ''' <summary>Clicks the main window's ribbon, navigation or menu item of that name (an item of a menu button's menu: the menus opened first).</summary>
     Public Sub PressItem(explorer As Form, name As String)
-        UserInput.Press(CType(Member(explorer, name), DevComponents.DotNetBar.BaseItem))
+        PressShown(explorer, CType(Member(explorer, name), DevComponents.DotNetBar.BaseItem))
+    End Sub
+
+    ''' <summary>Clicks the item; when it lies in a menu button's menu that is not open, the menu button is clicked first.</summary>
+    Public Sub PressShown(window As Control, item As DevComponents.DotNetBar.BaseItem)
+        Dim parent = TryCast(item.Parent, DevComponents.DotNetBar.ButtonItem)
+        Dim view = TryCast(GetType(DevComponents.DotNetBar.BaseItem).GetField("View", BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(item), Control)
+        If parent IsNot Nothing AndAlso (view Is Nothing OrElse Not OnUi(window, Function() view.Visible)) Then
+            PressShown(window, parent)
+        End If
+        UserInput.Press(item)
         Threading.Thread.Sleep(1500)
     End Sub
 
