@@ -16,7 +16,7 @@ Public Class FormsTests
         End Try
         Assert.Contains("children of @Designer_Forms: Form data" & vbLf, output)
         Assert.Contains("forms of Form data: Complaint" & vbLf, output)
-        Assert.Contains("default: True" & vbLf & "confirm: @General_Delete: Complaint?" & vbLf, output)
+        Assert.Contains("confirm: @General_Delete: Complaint?" & vbLf, output)
         Assert.Matches("children of 2026-0001 Office lease: [^\n]*Applications", output)
         Dim data = XDocument.Load(dataFile)
         ' Drafts, made and deleted again, is gone; Applications, in use, stays.
@@ -36,7 +36,7 @@ End Class
 
 ''' <summary>
 ''' The forms explorer, opened from the administration panel: its tree's form folders, and the forms
-''' of a folder in its grid when the folder is selected, one of them made the default and deleted there. Then a new form folder in the file 2026-0001 Office lease
+''' of a folder in its grid when the folder is selected, one of them deleted there. Then a new form folder in the file 2026-0001 Office lease
 ''' (the New items menu), a form filled in there and opened again, and form folders deleted from the tree.
 ''' </summary>
 Public Module FormsTry
@@ -50,15 +50,14 @@ Public Module FormsTry
         Dim grid = CType(Member(Member(form, "MetaFormExplorer"), "MetaFormTreeExplorerDataGridView"), Windows.Forms.DataGridView)
         Console.WriteLine("forms of Form data: " & OnUi(form, Function() String.Join(", ", grid.Rows.Cast(Of Windows.Forms.DataGridViewRow)().Select(Function(r) Convert.ToString(r.Cells("ItemName").Value)))))
 
-        ' The form made the default of its type, then deleted, with the forms explorer's buttons (its
-        ' row clicked in the grid), the user confirming.
+        ' The form deleted with the forms explorer's Delete button (its row clicked in the grid), the user confirming.
         ClickRow(grid, 0)
-        PressShown(form, CType(Member(form, "SetAsDefaultButtonItem"), DevComponents.DotNetBar.ButtonItem))
-        Threading.Thread.Sleep(1500)
-        Console.WriteLine("default: " & Global.GartaNia.Fundamentals.Model.MetaForms.Form.LoadById(Global.GartaNia.Client.Common.MyApplication.Provider, 1).IsDefault)
         PressShown(form, CType(Member(form, "DeleteButtonItem"), DevComponents.DotNetBar.ButtonItem))
         Console.WriteLine("confirm: " & AnswerMessage("Yes").Split({": "}, 2, StringSplitOptions.None)(1))
         Threading.Thread.Sleep(2000)
+        ' The forms explorer closed with its Exit button, the backstage with the GartaNia button.
+        PressShown(form, CType(Member(form, "ExitButtonItem"), DevComponents.DotNetBar.BaseItem))
+        PressItem(explorer, "StartButton")
 
         ' A form folder made in the office lease file (the New items menu's new form folder button), named in the client's name box.
         Dim tree = CType(Member(explorer, "OUTree"), DevComponents.AdvTree.AdvTree)

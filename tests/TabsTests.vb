@@ -196,7 +196,12 @@ Public Module TabsTry
 
     ''' <summary>Clicks the item; when it lies in a menu button's menu that is not open, the menu button is clicked first.</summary>
     Public Sub PressShown(window As Control, item As DevComponents.DotNetBar.BaseItem)
-        Dim parent = TryCast(item.Parent, DevComponents.DotNetBar.ButtonItem)
+        ' The menu button the item lies in (through the containers of its menu).
+        Dim owner = item.Parent
+        While owner IsNot Nothing AndAlso TypeOf owner IsNot DevComponents.DotNetBar.ButtonItem
+            owner = owner.Parent
+        End While
+        Dim parent = TryCast(owner, DevComponents.DotNetBar.ButtonItem)
         Dim view = TryCast(GetType(DevComponents.DotNetBar.BaseItem).GetField("View", BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(item), Control)
         If parent IsNot Nothing AndAlso (view Is Nothing OrElse Not OnUi(window, Function() view.Visible)) Then
             PressShown(window, parent)
