@@ -118,7 +118,7 @@ Public Module ScreenSteps
         Dim document = XDocument.Load(data)
         document.Root.Element("records").Add(
             New XElement("OrganizationalRole", New XAttribute("roleId", "49"), New XAttribute("displayName", "Tabs"), New XAttribute("description", ""), New XAttribute("isPermissionLocked", "0"),
-                New XElement("functions", {78479, 78481, 78482, 78483, 78484, 78362}.Select(Function(f) New XElement("OrganizationalFunction", New XAttribute("functionId", f))))),
+                New XElement("functions", {78481, 78482, 78483, 78484, 78362}.Select(Function(f) New XElement("OrganizationalFunction", New XAttribute("functionId", f))))),
             New XElement("AllowableUserPermission", New XAttribute("permissionId", "4900"), New XAttribute("roleId", "49"), New XAttribute("tableId", "165"), New XAttribute("recordId", "1"),
                 New XAttribute("userId", "1"), New XAttribute("allowed", "1"), New XAttribute("explicit", "1"), New XAttribute("isInherited", "0"), New XAttribute("name", "Demo User"), New XAttribute("roleName", "Tabs")))
         document.Save(data)

@@ -198,7 +198,7 @@ Public Module TabsTry
     Public Sub PressShown(window As Control, item As DevComponents.DotNetBar.BaseItem)
         ' The menu button the item lies in (through the containers of its menu).
         Dim owner = item.Parent
-        While owner IsNot Nothing AndAlso TypeOf owner IsNot DevComponents.DotNetBar.ButtonItem
+        While TypeOf owner Is DevComponents.DotNetBar.ItemContainer
             owner = owner.Parent
         End While
         Dim parent = TryCast(owner, DevComponents.DotNetBar.ButtonItem)
