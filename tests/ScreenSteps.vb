@@ -111,7 +111,7 @@ Public Module ScreenSteps
 
     ''' <summary>
     ''' Gives demo, in the test's copy of the data, the general functions that show the address book, journal,
-    ''' external publishing, mail list and digital post tabs and let it edit the agenda's settings (issue 38 gives
+    ''' external publishing and digital post tabs and let it edit the agenda's settings (issue 38 gives
     ''' them in the shipped data).
     ''' </summary>
     Public Sub GiveDemoTheTabs(data As String)

@@ -29,7 +29,7 @@ Public Class TabsMoreTests
         Dim server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("TabsMoreTests.server.log"))
         Try
             Dim output = ExplorerTry.RunInOwnProcess(port, "AgendaObjects")
-            Assert.Contains("meetings after the details: Spring meeting, Annual board meeting", output)
+            Assert.Contains("meetings after the details: Annual board meeting, Spring meeting", output)
             Assert.Contains("meetings after the delete: Spring meeting" & vbLf, output)
             Assert.DoesNotContain("failed", output)
             Assert.Equal({"Spring meeting"}, XDocument.Load(data).Root.Element("records").Elements("AgendaMeeting").Select(Function(m) m.Attribute("title").Value))
@@ -232,6 +232,8 @@ Public Module AgendaObjectsTry
         Dim field = WaitForObjectForm(host)
         TypeIntoField(field, "_TitleBox", "Annual board meeting")
         ClickChildButton(field)
+        ' The list shown anew with the Refresh button.
+        PressItem(explorer, "AgendaFunctionsRefreshButtonItem")
         Console.WriteLine("meetings after the details: " & Meetings(explorer))
 
         SelectMeeting(explorer, meetingId)
