@@ -2,7 +2,8 @@
 ' the share menu offers for publishing a selected document on an external site (those related to a
 ' site: WorkflowExternalSiteRelation records, each workflow with the kind of its relation), a desktop
 ' alert marked as shown (it is no longer among the user's desktop alerts), and whether a journal item is
-' in use (records are filed under it: TaxonomySelection records).
+' in use (records are filed under it: TaxonomySelection records), and the SID of a user's Windows account kept or
+' cleared (the client's log-out clears it).
 Partial Public Class JobHandler
 
     ''' <summary>
@@ -23,6 +24,14 @@ Partial Public Class JobHandler
                 Return String.Empty
             Case "Taxonomy_InUse"
                 Return _Data.Records("TaxonomySelection").Any(Function(s) Attr(s, "journalItemId") = P_(p, "itemId")).ToString()
+            Case "User_SaveSID"
+                ' The client's log-out clears the Windows account's SID kept for the user.
+                Dim user As XElement = _Data.FindUser("userId", P_(p, "userId"))
+                If user IsNot Nothing Then
+                    user.SetAttributeValue("sid", P_(p, "sid"))
+                    _Data.Save()
+                End If
+                Return String.Empty
         End Select
         Return Nothing
     End Function

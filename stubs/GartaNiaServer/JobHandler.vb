@@ -300,8 +300,8 @@ Partial Public Class JobHandler
                  "Agenda_FolderSave", "Agenda_FolderLoadById", "Agenda_FolderDelete"
                 Return RunTabsJob(name, p, caller)
 
-            ' ---- publishing workflows, desktop alerts shown, journal items in use (JobHandler.TabsMore.vb) ----
-            Case "Workflow_LoadForExternalPublish", "AlertMarkDesktopAsViewed", "Taxonomy_InUse"
+            ' ---- publishing workflows, desktop alerts shown, journal items in use, a user's SID (JobHandler.TabsMore.vb) ----
+            Case "Workflow_LoadForExternalPublish", "AlertMarkDesktopAsViewed", "Taxonomy_InUse", "User_SaveSID"
                 Return RunTabsMoreJob(name, p, caller)
 
             ' ---- moves, copies, OU folders and units, documents from templates (JobHandler.Move.vb) ----
