@@ -88,6 +88,8 @@ Public Class AddinTests
             word.AddMainDocumentPart().Document = New DocumentFormat.OpenXml.Wordprocessing.Document(New DocumentFormat.OpenXml.Wordprocessing.Body(
                 New DocumentFormat.OpenXml.Wordprocessing.Paragraph(New DocumentFormat.OpenXml.Wordprocessing.Run(New DocumentFormat.OpenXml.Wordprocessing.Text("Lease of the head-office floor, as edited")))))
         End Using
+        ' Its active version (2.0), which the add-in sends, holds what the copy holds.
+        store.Root.Element("records").Elements("DocumentContent").Single(Function(c) CStr(c.Attribute("path")) = "lease-agreement-2.0.docx").SetAttributeValue("content", Convert.ToBase64String(File.ReadAllBytes(_leaseAgreement)))
         Dim leaseNode = store.Root.Element("nodes").Elements("Document").Single(Function(d) CStr(d.Attribute("id")) = "1000")
         leaseNode.SetAttributeValue("checkedoutto", 1)
         leaseNode.SetAttributeValue("checkOutPath", _leaseAgreement)

@@ -226,7 +226,7 @@ Public Class ClientJobsTests
                     closedAfterSave = pump(5, Function() Not form.Visible)
                 End Sub)
 
-        Assert.Equal("%LOCALAPPDATA%\Gartania\HD", shownOld)
+        Assert.Equal("/tmp/gartania-demo", shownOld)
         Assert.True(closedAfterSave)
         Assert.Equal(folder, Users.User.LoadById(provider, provider.UserId, False, False).HomeDirectory)
         Assert.Equal(folder, provider.CurrentUser.HomeDirectory)
@@ -263,7 +263,7 @@ Public Class ClientJobsTests
     End Sub
 
     ''' <summary>
-    ''' A home directory of blanks only is refused at the new-folder field and nothing is stored.
+    ''' A home directory of blanks only is refused at the new-folder field and the stored one stays.
     ''' </summary>
     <Fact>
     Public Sub HomeDirectory_RefusesABlankFolder()
@@ -284,7 +284,7 @@ Public Class ClientJobsTests
 
         Assert.True(stayedOpen)
         Assert.False(String.IsNullOrEmpty(refusedError))
-        Assert.Equal("", If(Users.User.LoadById(provider, provider.UserId, False, False).HomeDirectory, ""))
+        Assert.Equal("/tmp/gartania-demo", Users.User.LoadById(provider, provider.UserId, False, False).HomeDirectory)
     End Sub
 
     ''' <summary>
