@@ -12,7 +12,6 @@
 Partial Public Class JobHandler
 
     Private Const NODETYPE_SHORTCUTFILE As String = "42"
-    Private Const NODETYPE_SHORTCUTDOCUMENT As String = "64"
     Private Const NODETYPE_ARCHIVEFOLDERNODE As String = "513"
     Private Const ARCHIVEFOLDER_TODAY As String = "1"
     Private Const NODETYPE_VIRTUALNODE As String = "19"
@@ -182,7 +181,8 @@ Partial Public Class JobHandler
             Select(Function(s) Tuple.Create(s, DocumentNode(CStr(s.Attribute("recordId"))))).Where(Function(s) s.Item2 IsNot Nothing).
             Select(Function(s)
                        Dim item As XElement = HierarchyItem(ShortcutNode(s.Item1, s.Item2, NODETYPE_DOCUMENT.ToString()))
-                       item.SetAttributeValue("type", NODETYPE_SHORTCUTDOCUMENT)
+                       ' A document's row, marked as the shortcut (isShortCut, which the client's document item reads).
+                       item.SetAttributeValue("isShortCut", 1)
                        Return item
                    End Function).ToList()
     End Function

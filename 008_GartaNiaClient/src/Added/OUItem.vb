@@ -214,6 +214,8 @@ Namespace UserInterface.OU
             Dim result As New OUItem()
             CopyMatchingProperties(item, result)
             result.ItemName = item.DisplayName
+            ' The creator, whom the item names CreatedBy_Id.
+            If TypeOf item Is Global.GartaNia.Fundamentals.Model.HierachyItems.Organization.OrganizationItem Then result.CreatedById = DirectCast(item, Global.GartaNia.Fundamentals.Model.HierachyItems.Organization.OrganizationItem).CreatedBy_Id
             result._SourceItem = item
             Return result
         End Function

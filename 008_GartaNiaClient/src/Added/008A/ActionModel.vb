@@ -349,9 +349,9 @@ Namespace ActionModel
                 Case Fundamentals.Enums.Job.CreateShortCutForDocument
                     Return CreateShortcut(Fundamentals.Enums.NodeType.Document, Fundamentals.Enums.TableId.Document, "@Document_NewShortCut")
                 Case Fundamentals.Enums.Job.ShortCutFileActionDelete
-                    Return DeleteShortcut(Fundamentals.Enums.TableId.File)
+                    Return DeleteShortcut(Me, Fundamentals.Enums.TableId.File)
                 Case Fundamentals.Enums.Job.ShortCutDocumentActionDelete
-                    Return DeleteShortcut(Fundamentals.Enums.TableId.Document)
+                    Return DeleteShortcut(Me, Fundamentals.Enums.TableId.Document)
             End Select
             Return DialogResult.Cancel
         End Function
@@ -374,15 +374,16 @@ Namespace ActionModel
             Return DialogResult.OK
         End Function
 
-        Private Function DeleteShortcut(tableId As Fundamentals.Enums.TableId) As DialogResult
-            If Common.MyApplication.MsgBox(Label.GetLabel("@General_Delete") & ": " & Name, MsgBoxStyle.YesNo Or MsgBoxStyle.Question, Label.GetLabel("@General_Delete")) <> MsgBoxResult.Yes Then
+        ''' <summary>Deletes the shortcut of the action (a shortcut job's, or a document job's on a shortcut's row).</summary>
+        Friend Shared Function DeleteShortcut(action As ActionBase, tableId As Fundamentals.Enums.TableId) As DialogResult
+            If Common.MyApplication.MsgBox(Label.GetLabel("@General_Delete") & ": " & action.Name, MsgBoxStyle.YesNo Or MsgBoxStyle.Question, Label.GetLabel("@General_Delete")) <> MsgBoxResult.Yes Then
                 Return DialogResult.Cancel
             End If
-            Dim shortCutId As Integer = If(CurrentShortcutId > 0, CurrentShortcutId, Fundamentals.Model.Shortcut.Shortcut.LoadShortCutId(Common.MyApplication.Provider, ParentId, ParentType, Id, tableId))
+            Dim shortCutId As Integer = If(action.CurrentShortcutId > 0, action.CurrentShortcutId, Fundamentals.Model.Shortcut.Shortcut.LoadShortCutId(Common.MyApplication.Provider, action.ParentId, action.ParentType, action.Id, tableId))
             If shortCutId <= 0 Then Return DialogResult.Cancel
             Fundamentals.Model.Shortcut.Shortcut.Delete(Common.MyApplication.Provider, shortCutId)
-            ActionId = shortCutId
-            DocumentAction.ShowResultOf(Me, ParentId, ParentType)
+            action.ActionId = shortCutId
+            DocumentAction.ShowResultOf(action, action.ParentId, action.ParentType)
             Return DialogResult.OK
         End Function
     End Class

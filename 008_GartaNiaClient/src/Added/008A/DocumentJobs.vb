@@ -30,7 +30,8 @@ Namespace ActionModel
                 Case Fundamentals.Enums.Job.DocumentCancelCheckOut, Fundamentals.Enums.Job.DocumentCancelCheckOutForceful
                     result = UndoCheckOut()
                 Case Fundamentals.Enums.Job.DocumentActionDelete
-                    result = DeleteToRecycleBin()
+                    ' On a shortcut's row (IsShortcut, as the main window hands it on) the shortcut is deleted, the document stays.
+                    result = If(IsShortcut, ShortCutAction.DeleteShortcut(Me, Fundamentals.Enums.TableId.Document), DeleteToRecycleBin())
                 Case Fundamentals.Enums.Job.RESTORE_DOCUMENT
                     result = RestoreFromRecycleBin()
                 Case Else
