@@ -5,7 +5,8 @@ Imports System.Windows.Forms
 ' The client's search in its main window (GartaNiaExplorer behind the licence checks, ExplorerTry)
 ' against the application-server stand-in, which evaluates each search against its data: the quick
 ' search box, the quick search window (by number, by title) and the address book's search; the search
-' tab with its detailed result list, a saved search with a date filter and an invalid search text.
+' tab with its detailed result list and an invalid search text (the saved searches lie out of reach under
+' Mono: README, the client's search).
 Public Class SearchTests
 
     <Fact>
@@ -23,7 +24,7 @@ Public Class SearchTests
     End Sub
 
     <Fact>
-    Public Sub SearchTab_FindsAChangedDocumentByItsNewTitle_RunsASavedSearchsDateFilter_AndRefusesAnInvalidText()
+    Public Sub SearchTab_FindsAChangedDocumentByItsNewTitle_AndRefusesAnInvalidText()
         Dim port = ServerStandIn.FreePort()
         Dim data = ServerStandIn.CopyData()
         File.WriteAllText(data, File.ReadAllText(data).Replace("<Document id=""1002"" name=""Balance sheet""", "<Document id=""1002"" name=""Balance sheet 2025"""))
@@ -32,8 +33,6 @@ Public Class SearchTests
             Dim output = ExplorerTry.RunInOwnProcess(port, "SearchTab")
             Assert.Contains("search tab '2025': 2026-0002 Annual accounts, Balance sheet 2025", output)
             Assert.Contains("search tab '-lease': @General_ParameterFreeTextInvalid", output)
-            Assert.Contains("saved searches: Edited since November", output)
-            Assert.Contains("saved search 'Edited since November': Lease agreement, Balance sheet 2025", output)
         Finally
             If Not server.HasExited Then server.Kill()
         End Try
@@ -142,7 +141,7 @@ Public Module QuickSearchTry
 
 End Module
 
-''' <summary>Works the search tab with the mouse and keys: a free text, an invalid one and a saved search; prints what each found.</summary>
+''' <summary>Works the search tab with the mouse and keys: a free text and an invalid one; prints what each found.</summary>
 Public Module SearchTabTry
 
     Public Sub Run(explorer As Form)
@@ -159,20 +158,6 @@ Public Module SearchTabTry
                                                                                    End Function))
         SearchFor(panel, "-lease")
         Console.WriteLine("search tab '-lease': " & SearchMessages.WaitFor("@General_ParameterFreeTextInvalid"))
-        ' The user's saved searches; the first one opened in the panel (a double click on it) and run.
-        DocumentJobsTry.Click(explorer, "SearchListAllButtonItem")
-        Dim saved As Object = Member(explorer, "AllSearches")
-        Dim grid = OnUi(explorer, Function() CType(saved.Grid, DataGridView))
-        Console.WriteLine("saved searches: " & QuickSearchTry.WaitUntil(explorer, Function() If(grid.Visible AndAlso grid.Rows.Count > 0, String.Join(", ", grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value))), Nothing)))
-        Dim cell = OnUi(explorer, Function() grid.GetCellDisplayRectangle(0, 0, False))
-        UserInput.ClickAt(grid, New Drawing.Point(cell.X + 10, cell.Y + cell.Height \ 2), True)
-        Threading.Thread.Sleep(1000)
-        SearchFor(panel, "")
-        Console.WriteLine("saved search 'Edited since November': " & QuickSearchTry.WaitUntil(explorer, Function()
-                                                                                                         Dim found As IEnumerable = CType(Member(explorer, "SearchResultHierarhyItems"), IEnumerable)
-                                                                                                         If found Is Nothing OrElse Not found.Cast(Of Object)().Any() Then Return Nothing
-                                                                                                         Return String.Join(", ", found.Cast(Of Object)().Select(Function(i) CStr(i.DisplayName)))
-                                                                                                     End Function))
     End Sub
 
     ''' <summary>Types text into the filter panel's free text box and presses Enter there.</summary>
