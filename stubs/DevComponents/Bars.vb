@@ -258,8 +258,8 @@ Namespace DevComponents.DotNetBar
     ''' Lays the shown bars of a ribbon panel out left to right in their order (top, then left), each as
     ''' wide as its items need in one row (within the bar's maximum width) or as the rest of the row
     ''' allows, its items then wrapped onto further rows; the bar's minimum width widens it as far as
-    ''' the row allows. A bar whose widest item does not fit in the rest of the row starts the next row.
-    ''' The ribbon grows to hold the rows.
+    ''' the row allows. A bar whose widest item does not fit in the rest of the row, or that would be
+    ''' higher there than in a row of its own, starts the next row. The ribbon grows to hold the rows.
     ''' </summary>
     Friend Class BarRows
         Inherits Layout.LayoutEngine
@@ -271,7 +271,7 @@ Namespace DevComponents.DotNetBar
             For Each bar In panel.Controls.Cast(Of Control)().Where(Function(c) c.Visible).OrderBy(Function(c) c.Top).ThenBy(Function(c) c.Left).ToList()
                 Dim natural = NaturalWidth(bar, area.Width)
                 Dim narrowest = Math.Min(natural, bar.GetPreferredSize(New Size(1, 0)).Width)
-                If x > area.Left AndAlso narrowest > area.Right - x Then
+                If x > area.Left AndAlso (narrowest > area.Right - x OrElse HeightAt(bar, Math.Min(natural, area.Right - x)) > HeightAt(bar, natural)) Then
                     x = area.Left
                     y += rowHeight
                     rowHeight = 0

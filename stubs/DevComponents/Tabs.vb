@@ -330,13 +330,21 @@ Namespace DevComponents.DotNetBar
     End Class
 
     ''' <summary>The panel shown for a button of a NavigationPane.</summary>
-    ''' <summary>The column of buttons of a NavigationPane; its layout can be saved and restored.</summary>
+    ''' <summary>
+    ''' The buttons of a NavigationPane, in rows as high as they need (the library shows the buttons that its
+    ''' NavigationBarHeight has no room for in a strip of small buttons); its layout can be saved and restored.
+    ''' </summary>
     Public Class NavigationBar
         Inherits ItemControl
 
         Public Sub New()
-            FlowDirection = FlowDirection.TopDown
-            AutoSize = True
+            WrapContents = True
+        End Sub
+
+        Protected Overrides Sub OnLayout(e As LayoutEventArgs)
+            MyBase.OnLayout(e)
+            Dim rows = GetPreferredSize(New Size(Width, 0)).Height
+            If Height <> rows Then Height = rows
         End Sub
 
         ''' <summary>The order, visibility and check of the buttons, as

@@ -95,6 +95,8 @@ Namespace UI.GartaniaTreeView
         Public Sub New(crumbBar As DevComponents.DotNetBar.CrumbBar)
             MyBase.New(crumbBar)
             TreeType = Fundamentals.Enums.TreeType.ContactType
+            ' It fills the address book's panel, which its caller adds it to as it is.
+            Dock = DockStyle.Fill
         End Sub
 
         Protected Overrides Sub OnHandleCreated(e As EventArgs)

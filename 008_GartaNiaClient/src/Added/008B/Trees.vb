@@ -59,6 +59,8 @@ Namespace UI.GartaniaTreeView
 
         Public Sub New(loadRoot As Boolean, crumbBar As DevComponents.DotNetBar.CrumbBar)
             MyBase.New(crumbBar)
+            ' It fills the journal's panel, which its callers add it to as it is.
+            Dock = DockStyle.Fill
             If loadRoot Then LoadRootNodes()
         End Sub
 
