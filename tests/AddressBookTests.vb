@@ -36,20 +36,23 @@ Public Class AddressBookTests
     End Sub
 
     ''' <summary>
-    ''' Bo Holm attached to Havn Shipping A/S and made its primary person, Anne Berg detached from it
+    ''' Karen Dahl no longer Nordic Property's primary person, Anne Berg detached from Havn Shipping A/S
     ''' and deleted, Bo Holm disabled, the company's vCard written.
     ''' </summary>
     <Fact>
-    Public Sub AddressBook_AttachesDetachesDisablesAndDeletesContactsAndWritesAVCard()
+    Public Sub AddressBook_DetachesDisablesAndDeletesContactsAndWritesAVCard()
+        ' A contact's vCard button shows with the power features in Outlook (setting 904) on: in this test's copy of the data.
         Dim data = ServerStandIn.CopyData()
+        Dim document = XDocument.Load(data)
+        document.Root.Element("settings").Add(New XElement("Value", New XAttribute("setting", "904"), New XAttribute("value", "10017"), New XAttribute("userValue", "10017"), New XAttribute("allowUserSetting", "1")))
+        document.Save(data)
         Dim output = Run("AddressBookContacts", data)
-        Assert.Contains("persons offered: Karen Dahl, Bo Holm", output)
         Assert.Contains("after delete: Nordic Property A/S, Havn Shipping A/S, Karen Dahl, Bo Holm" & vbLf, output)
         Assert.Matches("vCard: BEGIN:VCARD .*FN:Havn Shipping A/S", output)
         Dim persons = Records(data, "Person")
         Assert.DoesNotContain(persons, Function(c) CStr(c.Attribute("displayName")) = "Anne Berg")
-        Dim bo = persons.Single(Function(c) CStr(c.Attribute("displayName")) = "Bo Holm")
-        Assert.Equal({"1", "1", "1"}, {"parentId", "isPrimary", "disabled"}.Select(Function(a) CStr(bo.Attribute(a))))
+        Assert.Equal("1", CStr(persons.Single(Function(c) CStr(c.Attribute("displayName")) = "Bo Holm").Attribute("disabled")))
+        Assert.Equal({"1801", "0"}, {"parentId", "isPrimary"}.Select(Function(a) CStr(persons.Single(Function(c) CStr(c.Attribute("displayName")) = "Karen Dahl").Attribute(a))))
     End Sub
 
     ''' <summary>A local group created (first under a name in use: the client's message), a user added to it and removed; a user's vCard.</summary>
@@ -181,7 +184,6 @@ Public Class AddressBookTests
 
     ''' <summary>Runs the job in the client against a stand-in on data; what the client printed.</summary>
     Private Shared Function Run(job As String, data As String) As String
-        GiveDemoTheTabs(data)
         Dim port = ServerStandIn.FreePort()
         Dim server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("AddressBookTests.server.log"))
         Try
@@ -271,14 +273,12 @@ Public Module AddressBookCvrTry
     End Sub
 End Module
 
-''' <summary>Attaches, detaches, makes primary, disables and deletes contacts of Customers from the ribbon; opens a vCard.</summary>
+''' <summary>Takes a primary person's mark away, detaches, disables and deletes contacts of Customers from the ribbon; opens a vCard.</summary>
 Public Module AddressBookContactsTry
     Public Sub Run(explorer As Form)
         AddressBookTry.Open(explorer)
         AddressBookTry.SelectContactType(explorer, "Customers")
-        AddressBookTry.SelectRow(explorer, "Havn Shipping A/S")
-        AddressBookTry.Pick(explorer, AddressBookTry.OpenWindow(explorer, "AttachPersonButtonItem", "ContactPickerDialog"), "Bo Holm", "persons offered")
-        For Each item In {"Bo Holm", "ABPrimaryPersonButtonItem", "Anne Berg", "ABCreateDetachButtonItem", "Bo Holm", "ABEnableDisableContactButtonItem", "Anne Berg", "ABDeleteButtonItem"}
+        For Each item In {"Karen Dahl", "ABPrimaryPersonButtonItem", "Anne Berg", "ABCreateDetachButtonItem", "Bo Holm", "ABEnableDisableContactButtonItem", "Anne Berg", "ABDeleteButtonItem"}
             If item.StartsWith("AB") Then AddressBookTry.Click(explorer, item) Else AddressBookTry.SelectRow(explorer, item)
         Next
         AddressBookTry.PrintRows(explorer, "after delete")

@@ -108,19 +108,4 @@ Public Module ScreenSteps
         Threading.Thread.Sleep(2000)
         Return said
     End Function
-
-    ''' <summary>
-    ''' Gives demo, in the test's copy of the data, the general functions that show the address book, journal,
-    ''' external publishing and digital post tabs and let it edit the agenda's settings (issue 38 gives
-    ''' them in the shipped data).
-    ''' </summary>
-    Public Sub GiveDemoTheTabs(data As String)
-        Dim document = XDocument.Load(data)
-        document.Root.Element("records").Add(
-            New XElement("OrganizationalRole", New XAttribute("roleId", "49"), New XAttribute("displayName", "Tabs"), New XAttribute("description", ""), New XAttribute("isPermissionLocked", "0"),
-                New XElement("functions", {78481, 78482, 78483, 78484, 78362}.Select(Function(f) New XElement("OrganizationalFunction", New XAttribute("functionId", f))))),
-            New XElement("AllowableUserPermission", New XAttribute("permissionId", "4900"), New XAttribute("roleId", "49"), New XAttribute("tableId", "165"), New XAttribute("recordId", "1"),
-                New XAttribute("userId", "1"), New XAttribute("allowed", "1"), New XAttribute("explicit", "1"), New XAttribute("isInherited", "0"), New XAttribute("name", "Demo User"), New XAttribute("roleName", "Tabs")))
-        document.Save(data)
-    End Sub
 End Module

@@ -10,7 +10,7 @@ Public Class TabsMoreTests
     <Fact>
     Public Sub AgendaStages_TheLockUnlockStartAndEndButtonsMoveTheMeetingOnAsItsStatusLetsThem()
         Dim port = ServerStandIn.FreePort()
-        Dim data = TabsData()
+        Dim data = ServerStandIn.CopyData()
         Dim server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("TabsMoreTests.server.log"))
         Try
             Dim output = ExplorerTry.RunInOwnProcess(port, "AgendaStages")
@@ -25,7 +25,7 @@ Public Class TabsMoreTests
     <Fact>
     Public Sub AgendaMeetings_AMeetingIsOpenedAndRetitledAndDeleted()
         Dim port = ServerStandIn.FreePort()
-        Dim data = TabsData()
+        Dim data = ServerStandIn.CopyData()
         Dim server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("TabsMoreTests.server.log"))
         Try
             Dim output = ExplorerTry.RunInOwnProcess(port, "AgendaObjects")
@@ -41,7 +41,7 @@ Public Class TabsMoreTests
     <Fact>
     Public Sub AgendaFolders_AFolderIsMadeWithItsButtonRenamedInItsPropertiesAndDeleted()
         Dim port = ServerStandIn.FreePort()
-        Dim data = TabsData()
+        Dim data = ServerStandIn.CopyData()
         Dim server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("TabsMoreTests.server.log"))
         Try
             Dim output = ExplorerTry.RunInOwnProcess(port, "AgendaFolders")
@@ -59,7 +59,7 @@ Public Class TabsMoreTests
     <Fact>
     Public Sub Republish_ADocumentPublishedOnAFileSiteIsWrittenThereAgain()
         Dim port = ServerStandIn.FreePort()
-        Dim data = TabsData()
+        Dim data = ServerStandIn.CopyData()
         Dim site = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
         AddBalanceSheetContent(data, Text.Encoding.UTF8.GetBytes("Balance sheet 2025"))
         PointSiteAt(data, site)
@@ -81,7 +81,7 @@ Public Class TabsMoreTests
         Dim apiKey As Guid
         Dim signing = StartSigningService(signingUrl, apiKey)
         Dim port = ServerStandIn.FreePort()
-        Dim data = TabsData()
+        Dim data = ServerStandIn.CopyData()
         Dim server As Process = Nothing
         Try
             AddBalanceSheetContent(data, Text.Encoding.UTF8.GetBytes("Balance sheet 2025"))

@@ -13,7 +13,7 @@ Public Class TabsTests
     <Fact(Skip:="The Tasks tab's tree lists no task folder from the stand-in (its level under the task lists' root, parent 196, is empty), so the add-task menu stays disabled: the task lists of issue 41.")>
     Public Sub Tasks_ATaskOnADocumentAssignedToSecondIsInEachUsersListAndIsCompleted()
         Dim port = ServerStandIn.FreePort()
-        Dim data = TabsData()
+        Dim data = ServerStandIn.CopyData()
         Dim server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("TabsTests.server.log"))
         Try
             Dim output = ExplorerTry.RunInOwnProcess(port, "Tasks")
@@ -34,7 +34,7 @@ Public Class TabsTests
     <Fact>
     Public Sub Alerts_AnAlertSetOnADocumentFiresForItsUserAfterSecondChangesItAndTheBellListsIt()
         Dim port = ServerStandIn.FreePort()
-        Dim data = TabsData()
+        Dim data = ServerStandIn.CopyData()
         Dim server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("TabsTests.server.log"))
         Try
             Dim output = ExplorerTry.RunInOwnProcess(port, "Alerts")
@@ -51,7 +51,7 @@ Public Class TabsTests
     <Fact>
     Public Sub Agenda_ACommitteeItsMeetingAndAnItemWithAnAttachedDocument()
         Dim port = ServerStandIn.FreePort()
-        Dim data = TabsData()
+        Dim data = ServerStandIn.CopyData()
         Dim server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("TabsTests.server.log"))
         Try
             Dim output = ExplorerTry.RunInOwnProcess(port, "Agenda")
@@ -69,7 +69,7 @@ Public Class TabsTests
     <Fact>
     Public Sub OtherTabs_OpenBehindTheLicenceCheck()
         Dim port = ServerStandIn.FreePort()
-        Dim server = ServerStandIn.Start(port, TabsData(), ServerStandIn.LogTo("TabsTests.server.log"))
+        Dim server = ServerStandIn.Start(port, ServerStandIn.CopyData(), ServerStandIn.LogTo("TabsTests.server.log"))
         Try
             Dim output = ExplorerTry.RunInOwnProcess(port, "OtherTabs")
             For Each opened In {"JournalButtonItem: JournalRibbonTabItem", "EPButtonItem: EPRibbonTabItem",
@@ -85,7 +85,7 @@ Public Class TabsTests
     <Fact>
     Public Sub DigitalPost_TheFailedAndTheSelectedMessagesOfAShipmentGoToThePostServiceAndAReceiptIsShown()
         Dim port = ServerStandIn.FreePort()
-        Dim data = TabsData()
+        Dim data = ServerStandIn.CopyData()
         Dim server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("TabsTests.server.log"))
         Try
             Dim output = ExplorerTry.RunInOwnProcess(port, "DigitalPost")
@@ -103,7 +103,7 @@ Public Class TabsTests
     <Fact>
     Public Sub Journal_ItemsAreMadeAtTheTopAndUnderAnItemUnderFreeNamesAndOneIsDeleted()
         Dim port = ServerStandIn.FreePort()
-        Dim data = TabsData()
+        Dim data = ServerStandIn.CopyData()
         Dim server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("TabsTests.server.log"))
         Try
             Dim output = ExplorerTry.RunInOwnProcess(port, "Journal")
@@ -126,7 +126,7 @@ Public Class TabsTests
         Dim apiKey As Guid
         Dim signing = StartSigningService(signingUrl, apiKey)
         Dim port = ServerStandIn.FreePort()
-        Dim data = TabsData()
+        Dim data = ServerStandIn.CopyData()
         Dim server As Process = Nothing
         Try
             Dim content = Text.Encoding.UTF8.GetBytes("Balance sheet 2025: assets 1,200, liabilities 800")
@@ -154,7 +154,7 @@ Public Class TabsTests
     <Fact>
     Public Sub ExternalPublish_ADocumentIsPublishedOnAFileSiteListedAndUnpublished()
         Dim port = ServerStandIn.FreePort()
-        Dim data = TabsData()
+        Dim data = ServerStandIn.CopyData()
         Dim site = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
         AddBalanceSheetContent(data, Text.Encoding.UTF8.GetBytes("Balance sheet 2025"))
         PointSiteAt(data, site)
@@ -180,13 +180,6 @@ Public Module TabsTry
     ''' <summary>Calls the method name of target (private ones too) with args; reads what the window shows, presses nothing.</summary>
     Public Function CallMember(target As Object, name As String, ParamArray args As Object()) As Object
         Return target.GetType().GetMethods(Flags).First(Function(m) m.Name = name AndAlso m.GetParameters().Length = args.Length).Invoke(target, args)
-    End Function
-
-    ''' <summary>A copy of the stand-in's data in which demo sees the tabs (GiveDemoTheTabs).</summary>
-    Public Function TabsData() As String
-        Dim data = ServerStandIn.CopyData()
-        GiveDemoTheTabs(data)
-        Return data
     End Function
 
     ''' <summary>Clicks the main window's ribbon, navigation or menu item of that name (an item of a menu button's menu: the menus opened first).</summary>

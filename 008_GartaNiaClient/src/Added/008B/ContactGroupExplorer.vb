@@ -88,7 +88,7 @@ Namespace UserInterface.Contact
             Dim searchPanel As New Panel() With {.Dock = DockStyle.Top, .Height = 24}
             searchPanel.Controls.Add(SearchContactTextBoxItem)
             ' The view buttons beside the search box: companies, persons, the column views.
-            Dim viewBar As New DevComponents.DotNetBar.Bar() With {.Dock = DockStyle.Right, .Width = 260}
+            Dim viewBar As New DevComponents.DotNetBar.Bar() With {.Dock = DockStyle.Right, .AutoSize = True}
             ShowCompanyButtonItem.Text = Client.Label.GetLabel("@General_Company")
             ShowPersonButtonItem.Text = Client.Label.GetLabel("@General_Person")
             viewBar.Items.AddRange(New DevComponents.DotNetBar.BaseItem() {ShowCompanyButtonItem, ShowPersonButtonItem, ABColumnViewButtonItem})
