@@ -185,6 +185,20 @@ Namespace DevComponents.DotNetBar.Controls
 
         Public Property HighlightSelectedColumnHeaders As Boolean = True
         Public Property PaintEnhancedSelection As Boolean = True
+
+        ''' <summary>
+        ''' The grid has the focus of its window: it is focused, or it is where its window keeps the focus while the
+        ''' window is not active again after a dialog closed (a click on the grid puts it there, as Windows gives it back).
+        ''' </summary>
+        Public Overrides ReadOnly Property Focused As Boolean
+            Get
+                Dim active As Control = FindForm()
+                While TypeOf active Is ContainerControl
+                    active = DirectCast(active, ContainerControl).ActiveControl
+                End While
+                Return MyBase.Focused OrElse active Is Me
+            End Get
+        End Property
     End Class
 
     ''' <summary>A grid column of buttons. BeforeCellPaint is raised before each of its cells paints.</summary>
