@@ -350,7 +350,7 @@ Namespace DevComponents.DotNetBar
 
         Protected Overridable Sub UpdateView()
             If View Is Nothing Then Return
-            View.Text = Text
+            View.Text = ItemHost.Shown(Text)
             View.Visible = Visible
             View.Enabled = Enabled
             If TypeOf View Is ButtonBase Then DirectCast(View, ButtonBase).Image = Image
@@ -366,7 +366,7 @@ Namespace DevComponents.DotNetBar
 
         ''' <summary>Builds a menu entry for the item and its sub items.</summary>
         Friend Overridable Function CreateMenuItem() As ToolStripItem
-            Dim mi As New ToolStripMenuItem(Text, Image)
+            Dim mi As New ToolStripMenuItem(ItemHost.Shown(Text), Image)
             mi.Visible = Visible
             mi.Enabled = Enabled
             mi.ToolTipText = Tooltip
@@ -467,6 +467,22 @@ Namespace DevComponents.DotNetBar
         Public Sub ClosePopup()
             Expanded = False
         End Sub
+
+        ''' <summary>In a menu, the item's sub menu is built anew from its sub items each time it opens, after PopupOpen and PopupShowing.</summary>
+        Friend Overrides Function CreateMenuItem() As ToolStripItem
+            Dim entry = DirectCast(MyBase.CreateMenuItem(), ToolStripMenuItem)
+            AddHandler entry.DropDownOpening, Sub(sender, e)
+                                                  Dim args As New PopupOpenEventArgs()
+                                                  RaiseEvent PopupOpen(Me, args)
+                                                  If Not args.Cancel Then RaiseEvent PopupShowing(Me, EventArgs.Empty)
+                                                  entry.DropDownItems.Clear()
+                                                  If args.Cancel Then Return
+                                                  For Each s In SubItems
+                                                      If s.Visible Then entry.DropDownItems.AddRange(s.CreateMenuItems())
+                                                  Next
+                                              End Sub
+            Return entry
+        End Function
 
         ''' <summary>True while the pop-up is open; setting it opens or closes the pop-up.</summary>
         Public Overrides Property Expanded As Boolean
@@ -702,7 +718,7 @@ Namespace DevComponents.DotNetBar
 
         ''' <summary>A label in the menu; a click on it closes the menu and raises the item's Click.</summary>
         Friend Overrides Function CreateMenuItem() As ToolStripItem
-            Dim entry As New ToolStripLabel(Text) With {.Visible = Visible, .Enabled = Enabled}
+            Dim entry As New ToolStripLabel(ItemHost.Shown(Text)) With {.Visible = Visible, .Enabled = Enabled}
             AddHandler entry.Click, Sub(sender, e)
                                         Dim menu = TryCast(entry.Owner, ToolStripDropDown)
                                         If menu IsNot Nothing Then menu.Close(ToolStripDropDownCloseReason.ItemClicked)
@@ -844,7 +860,7 @@ Namespace DevComponents.DotNetBar
         End Function
 
         Friend Overrides Function CreateMenuItem() As ToolStripItem
-            Dim mi As New ToolStripMenuItem(Text) With {.Checked = Checked, .CheckOnClick = True}
+            Dim mi As New ToolStripMenuItem(ItemHost.Shown(Text)) With {.Checked = Checked, .CheckOnClick = True}
             AddHandler mi.CheckedChanged, Sub(s, e) Checked = mi.Checked
             Return mi
         End Function
@@ -1196,6 +1212,11 @@ Namespace DevComponents.DotNetBar
     End Interface
 
     Friend Module ItemHost
+        ''' <summary>An item's text as it shows: the library renders its text markup (&lt;b&gt;, &lt;u&gt;, &lt;font ...&gt; ...); here its tags are left out.</summary>
+        Friend Function Shown(value As String) As String
+            Return Global.System.Text.RegularExpressions.Regex.Replace(If(value, ""), "</?(b|i|u|s|strike|font|a|div|span|p|br|expand|symbol)\b[^>]*>", "", Global.System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+        End Function
+
         ''' <summary>Puts the views of the items into a container, in order.</summary>
         Friend Sub Fill(container As Control, items As SubItemsCollection, Optional keep As IEnumerable(Of Control) = Nothing)
             container.SuspendLayout()
