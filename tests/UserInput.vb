@@ -24,7 +24,7 @@ Public NotInheritable Class UserInput
         If menu Is Nothing Then Throw New InvalidOperationException($"'{item.Name}' ({item.Text}) is not shown: neither its control nor an open menu holds it")
         Dim where = CType(menu.Invoke(New Func(Of Object)(Function()
                                                               ' The entry shows the item's text without its markup tags, as the library renders them.
-                                                              Dim shown = Text.RegularExpressions.Regex.Replace(item.Text, "</?(b|i|u|s|strike|font|a|div|span|p|br|expand|symbol)\b[^>]*>", "", Text.RegularExpressions.RegexOptions.IgnoreCase)
+                                                              Dim shown = Global.System.Text.RegularExpressions.Regex.Replace(item.Text, "</?(b|i|u|s|strike|font|a|div|span|p|br|expand|symbol)\b[^>]*>", "", Global.System.Text.RegularExpressions.RegexOptions.IgnoreCase)
                                                               Dim entry = EntryOf(menu.Items, shown)
                                                               If entry Is Nothing Then Throw New InvalidOperationException($"the open menu has no entry '{item.Text}'")
                                                               If Not entry.Enabled Then Throw New InvalidOperationException($"the menu entry '{item.Text}' is disabled")
