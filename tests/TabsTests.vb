@@ -10,7 +10,7 @@ Imports GartaNia.Fundamentals.Model
 ' model from the test.
 Public Class TabsTests
 
-    <Fact(Skip:="The Tasks tab's tree lists no task folder from the stand-in (its level under the task lists' root, parent 196, is empty), so the add-task menu stays disabled: the task lists of issue 41.")>
+    <Fact>
     Public Sub Tasks_ATaskOnADocumentAssignedToSecondIsInEachUsersListAndIsCompleted()
         Dim port = ServerStandIn.FreePort()
         Dim data = ServerStandIn.CopyData()
