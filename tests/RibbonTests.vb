@@ -12,8 +12,8 @@ Public Class RibbonTests
         Dim server = ServerStandIn.Start(port, ServerStandIn.CopyData(), ServerStandIn.LogTo("RibbonTests.server.log"))
         Try
             Dim output = ExplorerTry.RunInOwnProcess(port, "Ribbon")
-            Assert.Contains("walked: @General_Organization, @General_Search, @Task_Tasks", output)
-            Assert.Contains(", administration" & vbLf, output)
+            Assert.Contains("walked: @General_Organization, @AddressBook, @Journal_Items, @General_Search, @Task_Tasks, @General_MailList, " &
+                            "@ExternalPublish_ExternalPublishView, @Agenda_AgendaSystem, @General_Signing, @general_digitalmail, administration" & vbLf, output)
             Assert.DoesNotContain("not pressable: ", output)
         Finally
             If Not server.HasExited Then server.Kill()
