@@ -361,11 +361,11 @@ End Module
 Public Module TasksTry
     Public Sub Run(explorer As Form)
         PressItem(explorer, "TaskButtonItem")
-        ' The tasks' folder selected in the tab's tree offers the add-task menu.
+        ' A task list selected in the tab's tree offers the add-task menu.
         Dim taskTree = CType(Member(explorer, "TaskListTree"), DevComponents.AdvTree.AdvTree)
         Dim folders = ExpandNode(OnUi(explorer, Function() taskTree.Nodes(0)))
         Console.WriteLine("task folders: " & String.Join(", ", folders.Select(Function(n) OnUi(explorer, Function() n.Text & " " & CType(n.Tag, Nodes.NodeBase).NodeType.ToString()))))
-        ClickNode(folders.First(Function(n) OnUi(explorer, Function() CType(n.Tag, Nodes.NodeBase).NodeType = Global.GartaNia.Fundamentals.Enums.NodeType.TaskNotification)))
+        ClickNode(folders.First(Function(n) OnUi(explorer, Function() CType(n.Tag, Nodes.NodeBase).NodeType = Global.GartaNia.Fundamentals.Enums.NodeType.TaskList)))
         PressSubItem(explorer, "TaskAddGeneralButtonItem", "Review")
         PickNode(ExplorerTry.WaitForForm("NodeSelectForm"), "Example Ltd", "Finance", "2026-0002 Annual accounts", "Balance sheet")
         Dim host As Form = Nothing
