@@ -239,10 +239,15 @@ Public Module TabsTry
         Return OnUi(field, Function() CType(Member(field, "DocumentBaseErrorProvider"), ErrorProvider).GetError(CType(Member(field, name), Control)))
     End Function
 
-    ''' <summary>Chooses the entry of the drop-down list whose text starts with text: the list clicked, the text typed, Return.</summary>
+    ''' <summary>
+    ''' Chooses the entry of the drop-down list whose text starts with text: the list clicked, Down (or Up)
+    ''' from the chosen entry to it, Return. (Mono's open list goes by each key's letter alone, so a typed
+    ''' word ends on the entry of its last letter.)
+    ''' </summary>
     Public Sub ChooseInList(box As ComboBox, text As String)
+        Dim steps = OnUi(box, Function() Enumerable.Range(0, box.Items.Count).First(Function(i) box.GetItemText(box.Items(i)).StartsWith(text)) - box.SelectedIndex)
         UserInput.Press(box)
-        UserInput.Type(text)
+        If steps <> 0 Then UserInput.Keys(Enumerable.Repeat(If(steps > 0, "Down", "Up"), Math.Abs(steps)).ToArray())
         UserInput.Keys("Return")
         Threading.Thread.Sleep(500)
     End Sub

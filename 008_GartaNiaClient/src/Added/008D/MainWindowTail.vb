@@ -116,9 +116,12 @@ Namespace UserInterface.Forms
     ''' <summary>Asks for the item a new general task is attached to; TargetNode is the item chosen.</summary>
     Public Class NotificationTreeSelect
         Public Property TargetNode As Fundamentals.Model.Nodes.NodeBase
+        ''' <summary>The item last chosen: a new task handed its id alone (type None) takes its type.</summary>
+        Public Shared Property LastTarget As Fundamentals.Model.Nodes.NodeBase
 
         Public Function ShowDialog() As DialogResult
             TargetNode = Global.GartaNia.Client.Forms.TreeOrganization.NodeSelectForm.Prompt(Label.GetLabel("@Task_SelectItem"), Nothing, NodeType.File, NodeType.Folder, NodeType.Document)
+            LastTarget = TargetNode
             Return If(TargetNode Is Nothing, DialogResult.Cancel, DialogResult.OK)
         End Function
     End Class

@@ -7,8 +7,8 @@ Namespace ActionModel
     Partial Public Class TaskListAction
 
         ''' <summary>
-        ''' AddTask makes a task of the task type in Value on the node Id/Type (a document or a file)
-        ''' and opens its form; EditTask and Task_Edit open the form of the task Id. OK when the task
+        ''' AddTask makes a task of the task type in Value on the node Id/Type (a document or a file; with
+        ''' type None, the item chosen for it in NotificationTreeSelect, whose id is ParentId) and opens its form; EditTask and Task_Edit open the form of the task Id. OK when the task
         ''' was saved; ActionId then holds its id.
         ''' </summary>
         Protected Overrides Function ExecuteJob() As DialogResult
@@ -21,6 +21,7 @@ Namespace ActionModel
                     newTask.StartDate = Date.UtcNow
                     newTask.DueDate = Date.UtcNow.Date.AddDays(7)
                     newTask.Priority = Fundamentals.Model.Notification.Notification.PriorityType.Normal
+                    If Type = Fundamentals.Enums.NodeType.None AndAlso UserInterface.Forms.NotificationTreeSelect.LastTarget?.Id = ParentId Then Id = ParentId : Type = UserInterface.Forms.NotificationTreeSelect.LastTarget.NodeType
                     If Type = Fundamentals.Enums.NodeType.Document OrElse Type = Fundamentals.Enums.NodeType.File Then
                         newTask.ReferenceTableId = If(Type = Fundamentals.Enums.NodeType.Document, Fundamentals.Enums.TableId.Document, Fundamentals.Enums.TableId.File)
                         newTask.ReferenceId = Id
