@@ -8,8 +8,9 @@ Namespace ActionModel
 
         ''' <summary>
         ''' AddTask makes a task of the task type in Value on the node Id/Type (a document or a file; with
-        ''' type None, the item chosen for it in NotificationTreeSelect, whose id is ParentId) and opens its form; EditTask and Task_Edit open the form of the task Id. OK when the task
-        ''' was saved; ActionId then holds its id.
+        ''' type None, the item chosen for it in NotificationTreeSelect, whose id is ParentId) and opens
+        ''' its form; EditTask and Task_Edit open the form of the task Id. OK when the task was saved;
+        ''' ActionId then holds its id.
         ''' </summary>
         Protected Overrides Function ExecuteJob() As DialogResult
             Dim provider As Fundamentals.Model.Provider = Common.MyApplication.Provider
