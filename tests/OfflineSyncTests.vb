@@ -83,7 +83,11 @@ Public Module OfflineSyncTry
         End Try
     End Sub
 
-    ''' <summary>Clicks the main window's ribbon button and waits for its job.</summary>
+    ''' <summary>
+    ''' Clicks the main window's ribbon button and waits for its job. Not a user's press: the buttons lie in
+    ''' OrganizationOfflineItemContainer, which the designer hides (GartaNiaExplorer.7.Designer.vb 309) and adds to
+    ''' no ribbon bar, and which nothing of the client shows.
+    ''' </summary>
     Private Sub ClickRibbonButton(explorer As Windows.Forms.Form, name As String)
         Dim button = CType(ExplorerTry.Member(explorer, name), DevComponents.DotNetBar.ButtonItem)
         OnUi(explorer, Sub() button.RaiseClick())

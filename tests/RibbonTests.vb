@@ -53,18 +53,25 @@ Public Module RibbonTry
     Private ReadOnly Flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
 
     Public Sub Run(explorer As Form)
+        Dim tabs = WalkTabs(explorer)
         Dim ribbon = CType(ExplorerTry.Member(explorer, "MainRibbon"), DevComponents.DotNetBar.RibbonControl)
-        Dim tabs = OnUi(explorer, Function() ribbon.Items.OfType(Of DevComponents.DotNetBar.RibbonTabItem)().Where(Function(t) t.Visible).ToList())
-        For Each ribbonTab In tabs
-            UserInput.Press(ribbonTab)
-            Threading.Thread.Sleep(1500)
-            PrintProblems(explorer, ribbonTab.Panel)
-        Next
         UserInput.Press(OnUi(explorer, Function() ribbon.QuickToolbarItems.OfType(Of DevComponents.DotNetBar.ApplicationButton)().First()))
         Threading.Thread.Sleep(1500)
         PrintProblems(explorer, CType(ExplorerTry.Member(explorer, "AdministrationPanel"), Control))
-        Console.WriteLine("walked: " & String.Join(", ", tabs.Select(Function(t) t.Text)) & ", administration")
+        Console.WriteLine("walked: " & String.Join(", ", tabs) & ", administration")
     End Sub
+
+    ''' <summary>Opens each shown tab of the window's ribbon (its MainRibbon) with the mouse and prints each shown button there that a user could not press; returns the tabs' texts.</summary>
+    Public Function WalkTabs(window As Form) As List(Of String)
+        Dim ribbon = CType(ExplorerTry.Member(window, "MainRibbon"), DevComponents.DotNetBar.RibbonControl)
+        Dim tabs = OnUi(window, Function() ribbon.Items.OfType(Of DevComponents.DotNetBar.RibbonTabItem)().Where(Function(t) t.Visible).ToList())
+        For Each ribbonTab In tabs
+            UserInput.Press(ribbonTab)
+            Threading.Thread.Sleep(1500)
+            PrintProblems(window, ribbonTab.Panel)
+        Next
+        Return tabs.Select(Function(t) t.Text).ToList()
+    End Function
 
     Public Sub PrintProblems(window As Form, shown As Control)
         For Each problem In OnUi(window, Function() Problems(shown))

@@ -158,11 +158,7 @@ Partial Public Class StudioTests
                                                          UserInput.Press(DirectCast(Member(form, "ExitButtonItem"), DevComponents.DotNetBar.BaseItem))
                                                          Settle()
                                                      End Sub)
-                     Dim grid = Find(Of DataGridView)(studio, "CustomDataGridViewX")
-                     Dim row = grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) DirectCast(r.DataBoundItem, WorkflowSearchResultItem).WorkflowId = 1)
-                     Dim cell = grid.GetCellDisplayRectangle(row.Cells.Cast(Of DataGridViewCell)().First(Function(c) c.Visible AndAlso c.ColumnIndex > 0).ColumnIndex, row.Index, True)
-                     UserInput.ClickAt(grid, New Drawing.Point(cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2), twice:=True)
-                     Settle()
+                     OpenInDesigner(studio, 1)
                  End Sub)
 
         Dim latest = WorkflowVersion.LoadLatestVersion(_provider, 1)
@@ -170,6 +166,47 @@ Partial Public Class StudioTests
         Assert.False(latest.Published)
         Assert.Contains("<CodeActivity x:Name=""Step1"" />" & addedStep & "</SequentialWorkflowActivity>", Text.Encoding.UTF8.GetString(latest.XomlFile))
         Assert.Equal(2, Global.GartaNia.Fundamentals.Model.Workflow.Workflow.LoadById(_provider, 1, False).WorkflowVersions.Count)
+    End Sub
+
+    ''' <summary>A double-click on the workflow's row of the main window's grid (the designer window opens after its warning).</summary>
+    Private Shared Sub OpenInDesigner(studio As ManagementStudio, workflowId As Integer)
+        Dim grid = Find(Of DataGridView)(studio, "CustomDataGridViewX")
+        Dim row = grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) DirectCast(r.DataBoundItem, WorkflowSearchResultItem).WorkflowId = workflowId)
+        Dim cell = grid.GetCellDisplayRectangle(row.Cells.Cast(Of DataGridViewCell)().First(Function(c) c.Visible AndAlso c.ColumnIndex > 0).ColumnIndex, row.Index, True)
+        UserInput.ClickAt(grid, New Drawing.Point(cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2), twice:=True)
+        Settle()
+    End Sub
+
+    ''' <summary>
+    ''' Each tab of the main window opened with the mouse, then a workflow's designer window: each button shown
+    ''' on their ribbons lies where a user can press it (RibbonTry, as for the client's ribbon).
+    ''' </summary>
+    <Fact>
+    Public Sub EachTabsAndTheDesignerWindowsShownButtons_LieUncoveredOnTheScreen()
+        Global.GartaNia.Workflow.ActivitiesV1.WebService.Shared.GartaNiaWebServerUrl = _url & "/GartaNia/GartaNiaWebServer/Service.asmx"
+        Dim problems As New List(Of String)
+        Dim walked As New List(Of String)
+        InStudio(Sub(studio)
+                     WhenShown("Form", Sub(box) UserInput.Press(Find(Of Button)(box, "save")))
+                     WhenShown("DesignWorkflowForm", Sub(form)
+                                                         Settle()
+                                                         problems.AddRange(RibbonTry.Problems(DirectCast(Member(form, "WorkflowRibbonPanel"), Control)))
+                                                         walked.Add(form.Name)
+                                                         UserInput.Press(DirectCast(Member(form, "Office2007StartButton"), DevComponents.DotNetBar.BaseItem))
+                                                         Settle()
+                                                         UserInput.Press(DirectCast(Member(form, "ExitButtonItem"), DevComponents.DotNetBar.BaseItem))
+                                                         Settle()
+                                                     End Sub)
+                     For Each ribbonTab In {studio.MonitorRibbonTabItem, studio.StudioRibbonTabItem, studio.EventManagerRibbonTabItem}
+                         Click(ribbonTab)
+                         problems.AddRange(RibbonTry.Problems(ribbonTab.Panel))
+                         walked.Add(ribbonTab.Text)
+                     Next
+                     Click(studio.StudioRibbonTabItem)
+                     OpenInDesigner(studio, 1)
+                 End Sub)
+        Assert.Equal({"@General_Monitor", "@General_Studio", "@Workflow_EventManager", "DesignWorkflowForm"}, walked)
+        Assert.Empty(problems)
     End Sub
 
     ' ---- what those jobs rest on ----
