@@ -14,8 +14,6 @@ Public Class FormsTests
         Finally
             If Not server.HasExited Then server.Kill()
         End Try
-        Assert.Contains("forms window's tabs walked: ", output)
-        Assert.DoesNotContain("not pressable: ", output)
         Assert.Contains("children of @Designer_Forms: Form data" & vbLf, output)
         Assert.Contains("forms of Form data: Complaint" & vbLf, output)
         Assert.Contains("confirm: @General_Delete: Complaint?" & vbLf, output)
@@ -46,9 +44,6 @@ Public Module FormsTry
         ClickPanelButton(explorer, "FormDesignerButtonItem")
         Dim form = ExplorerTry.WaitForForm("MetaFormsExplorerForm")
         Threading.Thread.Sleep(3000)
-        ' Each tab of its ribbon opened with the mouse, its shown buttons checked where a user would click them.
-        Console.WriteLine("forms window's tabs walked: " & String.Join(", ", RibbonTry.WalkTabs(form)))
-        UserInput.Press(CType(Member(form, "FormDesignRibbonTabItem"), DevComponents.DotNetBar.BaseItem))
         Dim formsTree = CType(Member(form, "FormDesignerTree"), DevComponents.AdvTree.AdvTree)
         OpenChild(OnUi(form, Function() formsTree.Nodes(0)), "Form data")
         Settle(form)

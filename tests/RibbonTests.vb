@@ -1,9 +1,9 @@
 Imports System.Drawing
 Imports System.Windows.Forms
 
-' The main window's ribbon and administration panel on the 1280x900 screen, behind the licence checks
-' (ExplorerTry): each tab and the backstage opened with the mouse, each button shown there checked where a
-' user would click it.
+' The main window's ribbon and administration panel and the forms window's ribbon on the 1280x900 screen, behind
+' the licence checks (ExplorerTry): each tab and the backstage opened with the mouse, each button shown there
+' checked where a user would click it.
 Public Class RibbonTests
 
     <Fact>
@@ -13,7 +13,8 @@ Public Class RibbonTests
         Try
             Dim output = ExplorerTry.RunInOwnProcess(port, "Ribbon")
             Assert.Contains("walked: @General_Organization, @AddressBook, @Journal_Items, @General_Search, @Task_Tasks, @General_MailList, " &
-                            "@ExternalPublish_ExternalPublishView, @Agenda_AgendaSystem, @General_Signing, @general_digitalmail, administration" & vbLf, output)
+                            "@ExternalPublish_ExternalPublishView, @Agenda_AgendaSystem, @General_Signing, @general_digitalmail, administration, " &
+                            "forms window: @MetaForms_Forms, @MetaForms_Fields" & vbLf, output)
             Assert.DoesNotContain("not pressable: ", output)
         Finally
             If Not server.HasExited Then server.Kill()
@@ -48,7 +49,7 @@ Public Class RibbonTests
     End Sub
 End Class
 
-''' <summary>Opens each shown tab of the main ribbon and the backstage with the mouse and prints each shown button that a user could not press there.</summary>
+''' <summary>Opens each shown tab of the main ribbon, the backstage and the forms window's tabs with the mouse and prints each shown button that a user could not press there.</summary>
 Public Module RibbonTry
     Private ReadOnly Flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
 
@@ -58,7 +59,11 @@ Public Module RibbonTry
         UserInput.Press(OnUi(explorer, Function() ribbon.QuickToolbarItems.OfType(Of DevComponents.DotNetBar.ApplicationButton)().First()))
         Threading.Thread.Sleep(1500)
         PrintProblems(explorer, CType(ExplorerTry.Member(explorer, "AdministrationPanel"), Control))
-        Console.WriteLine("walked: " & String.Join(", ", tabs) & ", administration")
+        ' The panel's forms button opens the forms window, whose tabs are walked the same way.
+        ClickPanelButton(explorer, "FormDesignerButtonItem")
+        Dim forms = ExplorerTry.WaitForForm("MetaFormsExplorerForm")
+        Threading.Thread.Sleep(3000)
+        Console.WriteLine("walked: " & String.Join(", ", tabs) & ", administration, forms window: " & String.Join(", ", WalkTabs(forms)))
     End Sub
 
     ''' <summary>Opens each shown tab of the window's ribbon (its MainRibbon) with the mouse and prints each shown button there that a user could not press; returns the tabs' texts.</summary>
