@@ -1,9 +1,9 @@
 Imports System.Drawing
 Imports System.Windows.Forms
 
-' The main window's ribbon and administration panel on the 1280x900 screen, behind the licence checks
-' (ExplorerTry): each tab and the backstage opened with the mouse, each button shown there checked where a
-' user would click it.
+' The main window's ribbon and administration panel and the forms window's ribbon on the 1280x900 screen, behind
+' the licence checks (ExplorerTry): each tab and the backstage opened with the mouse, each button shown there
+' checked where a user would click it.
 Public Class RibbonTests
 
     <Fact>
@@ -13,7 +13,8 @@ Public Class RibbonTests
         Try
             Dim output = ExplorerTry.RunInOwnProcess(port, "Ribbon")
             Assert.Contains("walked: @General_Organization, @AddressBook, @Journal_Items, @General_Search, @Task_Tasks, @General_MailList, " &
-                            "@ExternalPublish_ExternalPublishView, @Agenda_AgendaSystem, @General_Signing, @general_digitalmail, administration" & vbLf, output)
+                            "@ExternalPublish_ExternalPublishView, @Agenda_AgendaSystem, @General_Signing, @general_digitalmail, administration, " &
+                            "forms window: @MetaForms_Forms, @MetaForms_Fields" & vbLf, output)
             Assert.DoesNotContain("not pressable: ", output)
         Finally
             If Not server.HasExited Then server.Kill()
@@ -48,23 +49,34 @@ Public Class RibbonTests
     End Sub
 End Class
 
-''' <summary>Opens each shown tab of the main ribbon and the backstage with the mouse and prints each shown button that a user could not press there.</summary>
+''' <summary>Opens each shown tab of the main ribbon, the backstage and the forms window's tabs with the mouse and prints each shown button that a user could not press there.</summary>
 Public Module RibbonTry
     Private ReadOnly Flags As Reflection.BindingFlags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
 
     Public Sub Run(explorer As Form)
+        Dim tabs = WalkTabs(explorer)
         Dim ribbon = CType(ExplorerTry.Member(explorer, "MainRibbon"), DevComponents.DotNetBar.RibbonControl)
-        Dim tabs = OnUi(explorer, Function() ribbon.Items.OfType(Of DevComponents.DotNetBar.RibbonTabItem)().Where(Function(t) t.Visible).ToList())
-        For Each ribbonTab In tabs
-            UserInput.Press(ribbonTab)
-            Threading.Thread.Sleep(1500)
-            PrintProblems(explorer, ribbonTab.Panel)
-        Next
         UserInput.Press(OnUi(explorer, Function() ribbon.QuickToolbarItems.OfType(Of DevComponents.DotNetBar.ApplicationButton)().First()))
         Threading.Thread.Sleep(1500)
         PrintProblems(explorer, CType(ExplorerTry.Member(explorer, "AdministrationPanel"), Control))
-        Console.WriteLine("walked: " & String.Join(", ", tabs.Select(Function(t) t.Text)) & ", administration")
+        ' The panel's forms button opens the forms window, whose tabs are walked the same way.
+        ClickPanelButton(explorer, "FormDesignerButtonItem")
+        Dim forms = ExplorerTry.WaitForForm("MetaFormsExplorerForm")
+        Threading.Thread.Sleep(3000)
+        Console.WriteLine("walked: " & String.Join(", ", tabs) & ", administration, forms window: " & String.Join(", ", WalkTabs(forms)))
     End Sub
+
+    ''' <summary>Opens each shown tab of the window's ribbon (its MainRibbon) with the mouse and prints each shown button there that a user could not press; returns the tabs' texts.</summary>
+    Public Function WalkTabs(window As Form) As List(Of String)
+        Dim ribbon = CType(ExplorerTry.Member(window, "MainRibbon"), DevComponents.DotNetBar.RibbonControl)
+        Dim tabs = OnUi(window, Function() ribbon.Items.OfType(Of DevComponents.DotNetBar.RibbonTabItem)().Where(Function(t) t.Visible).ToList())
+        For Each ribbonTab In tabs
+            UserInput.Press(ribbonTab)
+            Threading.Thread.Sleep(1500)
+            PrintProblems(window, ribbonTab.Panel)
+        Next
+        Return tabs.Select(Function(t) t.Text).ToList()
+    End Function
 
     Public Sub PrintProblems(window As Form, shown As Control)
         For Each problem In OnUi(window, Function() Problems(shown))
