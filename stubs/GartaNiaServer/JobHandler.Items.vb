@@ -1,4 +1,4 @@
-' Stands in for the job of the GartaNia application server that fills the client's explorer grid: the
+' Stands in for the jobs of the GartaNia application server that fill the client's explorer grid (and reload one of its items): the
 ' items (organisation units and their folders, files, file folders, documents) under a parent of the
 ' tree, each written as the HierarchyItem element the client's OrganizationItem.FromXml reads, from
 ' the data file's tree nodes and the records of files and documents.
@@ -16,6 +16,10 @@ Partial Public Class JobHandler
                 Dim parentType As Integer = CInt(P_(p, "parentType"))
                 Return ListAnswer(_Data.Nodes.Where(Function(n) IsChildOf(n, parentId, parentType)).Select(Function(n) HierarchyItem(n)).Where(Function(i) i IsNot Nothing).
                                   Concat(ShortcutAndRecycleBinItems(parentId, parentType, caller)))
+            Case "GetOrganizationHierachyById"
+                ' One item of the grid, reloaded (e.g. a document after its check-in).
+                Dim node As XElement = _Data.Nodes.FirstOrDefault(Function(n) CStr(n.Attribute("id")) = P_(p, "id") AndAlso CStr(n.Attribute("nodeType")) = P_(p, "type"))
+                Return If(node Is Nothing, String.Empty, ObjectAnswer(HierarchyItem(node)))
         End Select
         Return Nothing
     End Function

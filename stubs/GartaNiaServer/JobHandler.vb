@@ -227,7 +227,7 @@ Partial Public Class JobHandler
                 Return RunExplorerJob(name, p, caller)
 
             ' ---- the items of the explorer grid under a tree node (JobHandler.Items.vb) ----
-            Case "GetOrganizationHierachyByParent"
+            Case "GetOrganizationHierachyByParent", "GetOrganizationHierachyById"
                 Return RunItemsJob(name, p, caller)
 
             ' ---- the search: quick search, search tab, saved searches, contacts (JobHandler.Search.vb) ----

@@ -200,7 +200,15 @@ Namespace ActionModel
             document.CheckOut(Globalization.CultureInfo.CurrentUICulture.Name, My.Application.LicenseLic, Nothing)
             If document.CheckOutToId <> Provider.UserId Then Return DialogResult.Cancel
             ActionId = document.Id
+            Dim ouExplorer As UserInterface.OU.OUTreeExplorer = TryCast(Explorer, UserInterface.OU.OUTreeExplorer)
+            Dim row As UserInterface.OU.OUItem = If(ouExplorer Is Nothing, Nothing, ouExplorer.SelectedItem)
             ShowResult(ParentId, ParentType)
+            ' The row checked out from holds the check-out too: the main window sets its ribbon from it after the job.
+            Dim reloaded As UserInterface.OU.OUItem = If(ouExplorer Is Nothing, Nothing, ouExplorer.SelectedItem)
+            If row IsNot Nothing AndAlso reloaded IsNot Nothing AndAlso row.Id = document.Id AndAlso reloaded.Id = document.Id Then
+                row.CheckedOutTo = reloaded.CheckedOutTo
+                row.CheckedOutToId = reloaded.CheckedOutToId
+            End If
             If IO.File.Exists(document.CheckOutPath) Then OpenWithProgram(document.CheckOutPath)
             Return DialogResult.OK
         End Function
