@@ -308,12 +308,12 @@ Public Module DocumentJobsTry
         Console.WriteLine("opened: " & WaitForText(AddressOf OpenedFiles, "Merger plan"))
     End Sub
 
-    ''' <summary>Checked out from the ribbon; the ribbon then offers Check in in Check out's place.</summary>
+    ''' <summary>Checked out from the ribbon; the ribbon then offers Check in in Check out's place at once, the row still selected.</summary>
     Private Sub CheckOutDocument(explorer As Form)
         SelectDocument(explorer, "Merger plan", "Example Ltd", "Legal", "2026-0003 Merger")
         Click(explorer, "CheckOutButtonItem")
         Console.WriteLine("checked out: " & WaitForText(AddressOf OpenedFiles, "Merger plan"))
-        SelectDocument(explorer, "Merger plan", "Example Ltd", "Legal", "2026-0003 Merger")
+        WaitUntil(Function() Not OpenForms().Contains("MessageBoxForm"), 10)
         Console.WriteLine("check in shown: {0}, check out shown: {1}", Shown(explorer, "CheckInButtonItem"), Shown(explorer, "CheckOutButtonItem"))
     End Sub
 
