@@ -96,6 +96,7 @@ Public Class DocumentJobsTests
         Assert.Contains("opened: Merger plan.txt = Plan of the merger, first version", _Run.Output)
         Assert.Contains("checked out: Merger plan.txt = Plan of the merger, first version", _Run.Output)
         Assert.Contains("check in shown: True, check out shown: False", _Run.Output)
+        Assert.Matches("after check-in: \r?\n", _Run.Output)
         Assert.Contains("opened: Merger plan.txt = Plan of the merger, second version", _Run.Output)
         Assert.Matches("versions: 1\.1 \* [^|]+ demo Dates agreed \| 1\.0 ", _Run.Output)
         Dim document = _Run.Records("Document").Single(Function(d) CStr(d.Attribute("title")) = "Merger plan")
@@ -333,6 +334,7 @@ Public Module DocumentJobsTry
         UserInput.Press(CType(Member(dialog, "_OkButton"), Control))
         WaitClosed(dialog)
         CloseMessage()
+        Console.WriteLine("after check-in: " & OpenForms())
         OpenDocument(explorer)
     End Sub
 
