@@ -96,6 +96,7 @@ Public Class DocumentJobsTests
         Assert.Contains("opened: Merger plan.txt = Plan of the merger, first version", _Run.Output)
         Assert.Contains("checked out: Merger plan.txt = Plan of the merger, first version", _Run.Output)
         Assert.Contains("check in shown: True, check out shown: False", _Run.Output)
+        Assert.Matches("after check-in: \r?\n", _Run.Output)
         Assert.Contains("opened: Merger plan.txt = Plan of the merger, second version", _Run.Output)
         Assert.Matches("versions: 1\.1 \* [^|]+ demo Dates agreed \| 1\.0 ", _Run.Output)
         Dim document = _Run.Records("Document").Single(Function(d) CStr(d.Attribute("title")) = "Merger plan")
@@ -308,12 +309,12 @@ Public Module DocumentJobsTry
         Console.WriteLine("opened: " & WaitForText(AddressOf OpenedFiles, "Merger plan"))
     End Sub
 
-    ''' <summary>Checked out from the ribbon; the ribbon then offers Check in in Check out's place.</summary>
+    ''' <summary>Checked out from the ribbon; the ribbon then offers Check in in Check out's place at once, the row still selected.</summary>
     Private Sub CheckOutDocument(explorer As Form)
         SelectDocument(explorer, "Merger plan", "Example Ltd", "Legal", "2026-0003 Merger")
         Click(explorer, "CheckOutButtonItem")
         Console.WriteLine("checked out: " & WaitForText(AddressOf OpenedFiles, "Merger plan"))
-        SelectDocument(explorer, "Merger plan", "Example Ltd", "Legal", "2026-0003 Merger")
+        WaitUntil(Function() Not OpenForms().Contains("MessageBoxForm"), 10)
         Console.WriteLine("check in shown: {0}, check out shown: {1}", Shown(explorer, "CheckInButtonItem"), Shown(explorer, "CheckOutButtonItem"))
     End Sub
 
@@ -333,6 +334,7 @@ Public Module DocumentJobsTry
         UserInput.Press(CType(Member(dialog, "_OkButton"), Control))
         WaitClosed(dialog)
         CloseMessage()
+        Console.WriteLine("after check-in: " & OpenForms())
         OpenDocument(explorer)
     End Sub
 
