@@ -305,6 +305,10 @@ Partial Public Class JobHandler
                  "Agenda_FolderSave", "Agenda_FolderLoadById", "Agenda_FolderDelete"
                 Return RunTabsJob(name, p, caller)
 
+            ' ---- the documents of a mail list type in a period (JobHandler.MailList.vb) ----
+            Case "DocumentMailList_LoadBySearchArgs", "DocumentMailListLoadBySearchArgs"
+                Return RunMailListJob(name, p)
+
             ' ---- publishing workflows, desktop alerts shown, journal items in use, a user's SID (JobHandler.TabsMore.vb) ----
             Case "Workflow_LoadForExternalPublish", "AlertMarkDesktopAsViewed", "Taxonomy_InUse", "User_SaveSID"
                 Return RunTabsMoreJob(name, p, caller)

@@ -355,7 +355,16 @@ Namespace UserInterface.OU
         Public Sub RefreshGrid(Optional reloadData As Boolean = False, Optional forceReload As Boolean = False,
                                Optional favouritesListFilter As Object = Nothing, Optional keepSelection As Boolean = False)
             Dim selection As List(Of Integer) = GetSelectedRowIndexlist()
-            If forceReload AndAlso Node IsNot Nothing AndAlso Common.MyApplication.Provider IsNot Nothing Then
+            If forceReload AndAlso ExplorerType = ExplorerTypeEnum.DocumentMailList AndAlso SearchFilter IsNot Nothing AndAlso Common.MyApplication.Provider IsNot Nothing Then
+                ' A mail list explorer lists the documents of its filter's mail list type and period.
+                Dim culture As Globalization.CultureInfo = Globalization.CultureInfo.CurrentCulture
+                Dim items = Fundamentals.Model.MailList.DocumentMailList.LoadBySearchArgs(Common.MyApplication.Provider, SearchFilter.DateFrom, SearchFilter.DateTo, SearchFilter.MailListTypeId,
+                    culture.DateTimeFormat.ShortDatePattern, culture.DateTimeFormat.ShortTimePattern, 0, 0, culture.Name)
+                OUItemList.Clear()
+                If items IsNot Nothing Then
+                    OUItemList.AddRange(items.Select(Function(item) OUItem.ConvertItemToOUItem(item, Resolution, ExplorerType, Nothing)))
+                End If
+            ElseIf forceReload AndAlso Node IsNot Nothing AndAlso Common.MyApplication.Provider IsNot Nothing Then
                 Dim culture As Globalization.CultureInfo = Globalization.CultureInfo.CurrentCulture
                 Dim items = Fundamentals.Model.HierachyItems.Organization.OrganizationItem.LoadByParent(Common.MyApplication.Provider, Node.Id, Node.NodeType, ExplorerViewId, ExplorerViewId, 0, NodeType.Unknown,
                     False, True, False, IsOpenedFromFavouriteTab, False, 0, ExplorerViewId, culture.DateTimeFormat.ShortDatePattern, culture.DateTimeFormat.ShortTimePattern, 0, 0, culture.Name)

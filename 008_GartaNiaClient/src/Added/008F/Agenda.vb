@@ -136,7 +136,7 @@ Namespace ActionModel
             Return ShowAndRefresh(action, New UserInterface.Agenda.AgendaItemEditField(item), Client.Label.GetLabel("@Agenda_NewItem"))
         End Function
 
-        ''' <summary>Opens the form; after a save the selected tree node's children and the explorer are loaded again.</summary>
+        ''' <summary>Opens the form; after a save the selected tree node's children (a meeting's: its committee's) and the explorer are loaded again.</summary>
         Private Shared Function ShowAndRefresh(action As ActionBase, field As BaseClasses.GartaNiaObjectDocumentBase, title As String) As DialogResult
             Using field
                 Dim result As DialogResult = CommonFunctions.OpenGartaniaObjectDocument(field.Key, field, title)
@@ -144,8 +144,14 @@ Namespace ActionModel
                 action.ActionId = CType(field, UserInterface.Agenda.IAgendaEditField).SavedId
                 Dim tree As UI.GartaniaTreeView.GartaniaTreeView = TryCast(action.Tree, UI.GartaniaTreeView.GartaniaTreeView)
                 If tree IsNot Nothing AndAlso tree.SelectedNode IsNot Nothing Then
-                    tree.LoadChildNodes(tree.SelectedNode)
-                    tree.SelectedNode.Expand()
+                    ' A meeting saved with a meeting selected shows among its committee's meetings.
+                    If TypeOf field Is UserInterface.Agenda.AgendaMeetingEditField AndAlso TypeOf tree.SelectedNode.Tag Is Fundamentals.Model.Nodes.NodeBase AndAlso
+                            CType(tree.SelectedNode.Tag, Fundamentals.Model.Nodes.NodeBase).NodeType = Fundamentals.Enums.NodeType.AgendaMeeting Then
+                        ReloadParentLevel(action)
+                    Else
+                        tree.LoadChildNodes(tree.SelectedNode)
+                        tree.SelectedNode.Expand()
+                    End If
                 End If
                 If TypeOf action.Explorer Is UserInterface.AgendaExplorer Then DirectCast(action.Explorer, UserInterface.AgendaExplorer).RefreshList()
                 Return result
