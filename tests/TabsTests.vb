@@ -57,9 +57,23 @@ Public Class TabsTests
             Dim output = ExplorerTry.RunInOwnProcess(port, "Agenda")
             Assert.Contains("committees: Board of directors, Finance committee", output)
             Assert.Contains("meeting without a date: @General_FieldIsMandatory", output)
+            Assert.Contains("tree after saving: Spring meeting, Board meeting", output)
             Assert.Contains("meetings of Board of directors: Spring meeting, Board meeting", output)
             Assert.Contains("items of Board meeting: Approval of the accounts", output)
             Assert.Contains("attached to Approval of the accounts: Balance sheet (xlsx)", output)
+            Assert.DoesNotContain("failed", output)
+        Finally
+            If Not server.HasExited Then server.Kill()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub MailList_AFileImportedIntoAMailListTypeIsListedByTheTabsSearch()
+        Dim port = ServerStandIn.FreePort()
+        Dim server = ServerStandIn.Start(port, ServerStandIn.CopyData(), ServerStandIn.LogTo("TabsTests.server.log"))
+        Try
+            Dim output = ExplorerTry.RunInOwnProcess(port, "MailList")
+            Assert.Contains("mail list Incoming mail: Letter of complaint", output)
             Assert.DoesNotContain("failed", output)
         Finally
             If Not server.HasExited Then server.Kill()
@@ -453,6 +467,8 @@ Public Module AgendaTry
         Dim picker = CType(Member(field, "_StartPicker"), Control)
         UserInput.ClickAt(picker, New Drawing.Point(8, OnUi(host, Function() picker.Height \ 2)))
         ClickChildButton(field)
+        Threading.Thread.Sleep(2000)
+        Console.WriteLine("tree after saving: " & AgendaMoreTry.NodeNames(explorer, board))
 
         ' The committee's meetings shown anew (its Refresh button), the new one selected.
         ClickNode(board)
@@ -474,6 +490,31 @@ Public Module AgendaTry
         Dim itemNode = Nodes.NodeBase.LoadTreeLevel(provider, meeting.Tag.Id, Global.GartaNia.Fundamentals.Enums.NodeType.AgendaMeeting, Global.GartaNia.Fundamentals.Enums.NodeType.Unknown, Global.GartaNia.Fundamentals.Enums.TreeType.AgendaTree, showDocuments:=True).Single()
         Dim attached = Agenda.AgendaAttachment.LoadByAgendaItemId(provider, CType(itemNode, Nodes.Document).AgendaItemId)
         Console.WriteLine("attached to " & itemNode.Name & ": " & String.Join(", ", attached.Select(Function(a) $"{a.DocumentTitle} ({a.Extension})")))
+    End Sub
+End Module
+
+''' <summary>
+''' Mail list: on the mail list tab demo imports a file into the mail list type Incoming mail (the
+''' documents go into the file Annual accounts); the tab's search then lists it.
+''' </summary>
+Public Module MailListTry
+    Public Sub Run(explorer As Form)
+        PressItem(explorer, "MailListButtonItem")
+        PressItem(explorer, "MailListImportToMailListButtonItem")
+        Dim wizard = DocumentJobsTry.WaitFor("MailImportWizard")
+        UserInput.Press(CType(Member(wizard, "_LocationButton"), Button))
+        PickNode(ExplorerTry.WaitForForm("NodeSelectForm"), "Example Ltd", "Finance", "2026-0002 Annual accounts")
+        Dim letter = IO.Path.Combine(IO.Path.GetTempPath(), "Letter of complaint.txt")
+        IO.File.WriteAllText(letter, "The delivery came two weeks late.")
+        UserInput.Press(CType(Member(wizard, "_AddButton"), Button))
+        DocumentJobsTry.PickFile(letter)
+        Threading.Thread.Sleep(1000)
+        UserInput.Press(CType(Member(wizard, "_ImportButton"), Button))
+        DocumentJobsTry.WaitClosed(wizard)
+        UserInput.Press(CType(Member(Member(explorer, "DocumentMailListSearchFilter1"), "_SearchButton"), Button))
+        Threading.Thread.Sleep(2000)
+        Dim grid = Member(explorer, "MailListDocumentExplorer")
+        Console.WriteLine("mail list Incoming mail: " & OnUi(explorer, Function() String.Join(", ", Enumerable.Range(0, CInt(grid.RowsCount)).Select(Function(i) CStr(grid.GetOuItemByRowIndex(i).ItemName)))))
     End Sub
 End Module
 
