@@ -590,15 +590,14 @@ End Module
 
 ''' <summary>
 ''' External publishing: demo publishes the document Balance sheet on the file site Annual reports
-''' (the share menu's publish entry of the site), the external publishing tab lists it, and demo
+''' (the share menu's publish entry of the site), the external publishing tab lists it (its Search button), and demo
 ''' unpublishes it marked.
 ''' </summary>
 Public Module ExternalPublishTry
     Public Sub Run(explorer As Form)
         SelectBalanceSheet(explorer)
         Publish(explorer, "Annual reports")
-        PressItem(explorer, "EPButtonItem")
-        Dim list = CType(Member(explorer, "EPElementsExplorer"), Global.GartaNia.Client.UserInterface.Forms.ExternalPublish.ExternalPublishedElementsExplorer)
+        Dim list = OpenList(explorer)
         Dim rows = OnUi(explorer, Function() list.Items.ToList())
         Dim published = rows.Single().Element
         Dim file = published.Location.Replace("\"c, "/"c)
@@ -607,6 +606,14 @@ Public Module ExternalPublishTry
         PressItem(explorer, "EPUnpublishMarkedButtonItem")
         Console.WriteLine("after unpublishing: {0}, on the site: {1}", OnUi(explorer, Function() list.Items.Count), IO.File.Exists(file))
     End Sub
+
+    ''' <summary>The external publishing tab, its list shown with the filter's Search button.</summary>
+    Public Function OpenList(explorer As Form) As Global.GartaNia.Client.UserInterface.Forms.ExternalPublish.ExternalPublishedElementsExplorer
+        PressItem(explorer, "EPButtonItem")
+        UserInput.Press(CType(Member(Member(explorer, "ExternalPublishFilter"), "SearchButton"), Control))
+        Threading.Thread.Sleep(1500)
+        Return CType(Member(explorer, "EPElementsExplorer"), Global.GartaNia.Client.UserInterface.Forms.ExternalPublish.ExternalPublishedElementsExplorer)
+    End Function
 
     ''' <summary>The share menu's publish entry of the site, for the selected document.</summary>
     Public Sub Publish(explorer As Form, site As String)

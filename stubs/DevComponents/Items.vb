@@ -374,6 +374,8 @@ Namespace DevComponents.DotNetBar
                 If s.Visible Then mi.DropDownItems.AddRange(s.CreateMenuItems())
             Next
             AddHandler mi.Click, Sub(sender, e) If SubItems.Count = 0 Then RaiseClick()
+            ' The sub menu opens beside its menu, on the left where the screen's edge leaves no room on the right (Mono pushes it back over its entry).
+            AddHandler mi.DropDownOpened, Sub(sender, e) If mi.Owner IsNot Nothing AndAlso mi.DropDown.Left < mi.Owner.Right Then mi.DropDown.Left = mi.Owner.Left - mi.DropDown.Width
             Return mi
         End Function
 
