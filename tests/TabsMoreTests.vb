@@ -85,24 +85,24 @@ Public Class TabsMoreTests
         Dim server As Process = Nothing
         Try
             AddBalanceSheetContent(data, Text.Encoding.UTF8.GetBytes("Balance sheet 2025"))
-            ' A second document of the file: Notes, with its record, active version and content.
+            ' A second document of the file: Notes, a PDF, with its record, active version and content.
             Dim document = XDocument.Load(data)
             Dim balanceSheet = document.Root.Element("nodes").Elements("Document").Single(Function(d) d.Attribute("id").Value = "1002")
             Dim notes = New XElement(balanceSheet)
             notes.SetAttributeValue("id", "1090")
             notes.SetAttributeValue("name", "Notes")
-            notes.SetAttributeValue("extension", "txt")
+            notes.SetAttributeValue("extension", "pdf")
             balanceSheet.AddAfterSelf(notes)
             Dim records = document.Root.Element("records")
             Dim record = New XElement(records.Elements("Document").Single(Function(d) d.Attribute("id").Value = "1002"))
             record.SetAttributeValue("id", "1090")
             record.SetAttributeValue("title", "Notes")
-            record.SetAttributeValue("extension", "txt")
+            record.SetAttributeValue("extension", "pdf")
             Dim version = New XElement(records.Elements("DocumentVersion").Single(Function(v) v.Attribute("id").Value = "5003"))
             version.SetAttributeValue("id", "5090")
             version.SetAttributeValue("documentId", "1090")
-            version.SetAttributeValue("contentPath", "notes.txt")
-            records.Add(record, version, New XElement("DocumentContent", New XAttribute("path", "notes.txt"), New XAttribute("extension", "txt"),
+            version.SetAttributeValue("contentPath", "notes.pdf")
+            records.Add(record, version, New XElement("DocumentContent", New XAttribute("path", "notes.pdf"), New XAttribute("extension", "pdf"),
                                                        New XAttribute("content", Convert.ToBase64String(Text.Encoding.UTF8.GetBytes("Notes to the accounts")))))
             document.Save(data)
             PointAtSigningService(data, signingUrl, apiKey)
@@ -124,10 +124,6 @@ Public Class TabsMoreTests
         End Try
     End Sub
 End Class
-
-''' <summary>
-''' Signing of several documents: demo selects both documents of the file and asks for their
-''' electronic signing with the ribbon's button, to Anne Berg.
 
 ''' <summary>
 ''' Signing of several documents: demo selects both documents of the file (Ctrl+A in the explorer's list)

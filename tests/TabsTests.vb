@@ -323,11 +323,17 @@ Public Module TabsTry
         Return signing
     End Function
 
-    ''' <summary>The settings that lead 044 to the signing service (url, account 42, apiKey) in the data: the service of the test's own port.</summary>
+    ''' <summary>
+    ''' The settings that lead 044 to the signing service (url, account 42, apiKey) in the data: the service of the test's own port.
+    ''' The Balance sheet's draft 1.1 is published as 1.0 (a draft is not sent for signing).
+    ''' </summary>
     Public Sub PointAtSigningService(data As String, signingUrl As String, apiKey As Guid)
         Dim document = XDocument.Load(data)
         For Each pair In {({"607", signingUrl}), ({"2718", "42"}), ({"2719", apiKey.ToString()})}
             document.Root.Element("settings").Elements("Value").Single(Function(v) v.Attribute("setting").Value = pair(0)).SetAttributeValue("value", pair(1))
+        Next
+        For Each version In document.Root.Descendants().Where(Function(e) CStr(e.Attribute("minorVersion")) = "1" AndAlso (CStr(e.Attribute("id")) = "1002" OrElse CStr(e.Attribute("id")) = "5003"))
+            version.SetAttributeValue("minorVersion", "0")
         Next
         document.Save(data)
     End Sub
