@@ -136,7 +136,7 @@ Public Module MultiSigningTry
         Threading.Thread.Sleep(1000)
         Dim grid = Member(explorer, "OUTreeExplorer")
         Console.WriteLine("selected: " & OnUi(explorer, Function() CInt(grid.SelectedItems.Count)))
-        PressItem(explorer, "SignelectronicallyButtonItem")
+        PressItem(explorer, "RequestSigningButtonItem")
         Dim host As Form = Nothing
         Dim field = WaitForObjectForm(host)
         TypeIntoField(field, "_NameBox", "Anne Berg")

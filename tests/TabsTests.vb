@@ -582,7 +582,7 @@ End Module
 Public Module SigningTry
     Public Sub Run(explorer As Form)
         SelectBalanceSheet(explorer)
-        PressItem(explorer, "SignelectronicallyButtonItem")
+        PressItem(explorer, "RequestSigningButtonItem")
         Dim host As Form = Nothing
         Dim field = WaitForObjectForm(host)
         TypeIntoField(field, "_NameBox", "Anne Berg")

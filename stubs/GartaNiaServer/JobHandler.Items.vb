@@ -67,7 +67,8 @@ Partial Public Class JobHandler
             Case "FileFolder"
                 item.Add(New XAttribute("fileId", CStr(node.Attribute("FileID"))))
             Case "Document"
-                item.Add(New XAttribute("fileId", CStr(node.Attribute("FileID"))), New XAttribute("extension", CStr(node.Attribute("extension"))),
+                ' The item's extension has its dot, as the client's checks compare it (".pdf", ".xml"); the node keeps it without.
+                item.Add(New XAttribute("fileId", CStr(node.Attribute("FileID"))), New XAttribute("extension", "." & If(CStr(node.Attribute("extension")), "").TrimStart("."c)),
                          New XAttribute("documentTypeId", CStr(node.Attribute("documentTypeId"))), New XAttribute("documentUsageType", "0"),
                          New XAttribute("majorVersion", CStr(node.Attribute("majorVersion"))), New XAttribute("minorVersion", CStr(node.Attribute("minorVersion"))),
                          New XAttribute("number", Value(record, "number", "")), New XAttribute("checkedOutToId", CStr(node.Attribute("checkedoutto"))),
