@@ -85,6 +85,7 @@ Public Class TabsMoreTests
         Dim server As Process = Nothing
         Try
             AddBalanceSheetContent(data, Text.Encoding.UTF8.GetBytes("Balance sheet 2025"))
+            PointAtSigningService(data, signingUrl, apiKey)
             ' A second document of the file: Notes, a PDF, with its record, active version and content.
             Dim document = XDocument.Load(data)
             Dim balanceSheet = document.Root.Element("nodes").Elements("Document").Single(Function(d) d.Attribute("id").Value = "1002")
@@ -105,7 +106,6 @@ Public Class TabsMoreTests
             records.Add(record, version, New XElement("DocumentContent", New XAttribute("path", "notes.pdf"), New XAttribute("extension", "pdf"),
                                                        New XAttribute("content", Convert.ToBase64String(Text.Encoding.UTF8.GetBytes("Notes to the accounts")))))
             document.Save(data)
-            PointAtSigningService(data, signingUrl, apiKey)
             server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("TabsMoreTests.server.log"))
 
             Dim output = ExplorerTry.RunInOwnProcess(port, "MultiSigning")
