@@ -85,27 +85,27 @@ Public Class TabsMoreTests
         Dim server As Process = Nothing
         Try
             AddBalanceSheetContent(data, Text.Encoding.UTF8.GetBytes("Balance sheet 2025"))
-            ' A second document of the file: Notes, with its record, active version and content.
+            PointAtSigningService(data, signingUrl, apiKey)
+            ' A second document of the file: Notes, a PDF, with its record, active version and content.
             Dim document = XDocument.Load(data)
             Dim balanceSheet = document.Root.Element("nodes").Elements("Document").Single(Function(d) d.Attribute("id").Value = "1002")
             Dim notes = New XElement(balanceSheet)
             notes.SetAttributeValue("id", "1090")
             notes.SetAttributeValue("name", "Notes")
-            notes.SetAttributeValue("extension", "txt")
+            notes.SetAttributeValue("extension", "pdf")
             balanceSheet.AddAfterSelf(notes)
             Dim records = document.Root.Element("records")
             Dim record = New XElement(records.Elements("Document").Single(Function(d) d.Attribute("id").Value = "1002"))
             record.SetAttributeValue("id", "1090")
             record.SetAttributeValue("title", "Notes")
-            record.SetAttributeValue("extension", "txt")
+            record.SetAttributeValue("extension", "pdf")
             Dim version = New XElement(records.Elements("DocumentVersion").Single(Function(v) v.Attribute("id").Value = "5003"))
             version.SetAttributeValue("id", "5090")
             version.SetAttributeValue("documentId", "1090")
-            version.SetAttributeValue("contentPath", "notes.txt")
-            records.Add(record, version, New XElement("DocumentContent", New XAttribute("path", "notes.txt"), New XAttribute("extension", "txt"),
+            version.SetAttributeValue("contentPath", "notes.pdf")
+            records.Add(record, version, New XElement("DocumentContent", New XAttribute("path", "notes.pdf"), New XAttribute("extension", "pdf"),
                                                        New XAttribute("content", Convert.ToBase64String(Text.Encoding.UTF8.GetBytes("Notes to the accounts")))))
             document.Save(data)
-            PointAtSigningService(data, signingUrl, apiKey)
             server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("TabsMoreTests.server.log"))
 
             Dim output = ExplorerTry.RunInOwnProcess(port, "MultiSigning")
@@ -126,10 +126,6 @@ Public Class TabsMoreTests
 End Class
 
 ''' <summary>
-''' Signing of several documents: demo selects both documents of the file and asks for their
-''' electronic signing with the ribbon's button, to Anne Berg.
-
-''' <summary>
 ''' Signing of several documents: demo selects both documents of the file (Ctrl+A in the explorer's list)
 ''' and asks for their electronic signing with the ribbon's button, to Anne Berg.
 ''' </summary>
@@ -140,7 +136,7 @@ Public Module MultiSigningTry
         Threading.Thread.Sleep(1000)
         Dim grid = Member(explorer, "OUTreeExplorer")
         Console.WriteLine("selected: " & OnUi(explorer, Function() CInt(grid.SelectedItems.Count)))
-        PressItem(explorer, "SignelectronicallyButtonItem")
+        PressItem(explorer, "RequestSigningButtonItem")
         Dim host As Form = Nothing
         Dim field = WaitForObjectForm(host)
         TypeIntoField(field, "_NameBox", "Anne Berg")
@@ -283,8 +279,7 @@ Public Module RepublishTry
     Public Sub Run(explorer As Form)
         SelectBalanceSheet(explorer)
         ExternalPublishTry.Publish(explorer, "Annual reports")
-        PressItem(explorer, "EPButtonItem")
-        Dim list = CType(Member(explorer, "EPElementsExplorer"), Global.GartaNia.Client.UserInterface.Forms.ExternalPublish.ExternalPublishedElementsExplorer)
+        Dim list = ExternalPublishTry.OpenList(explorer)
         Dim rows = OnUi(explorer, Function() list.Items.ToList())
         Dim file = rows.Single().Element.Location.Replace("\"c, "/"c)
         IO.File.Delete(file)

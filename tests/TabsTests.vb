@@ -342,11 +342,17 @@ Public Module TabsTry
         Return signing
     End Function
 
-    ''' <summary>The settings that lead 044 to the signing service (url, account 42, apiKey) in the data: the service of the test's own port.</summary>
+    ''' <summary>
+    ''' The settings that lead 044 to the signing service (url, account 42, apiKey) in the data: the service of the test's own port.
+    ''' The Balance sheet's draft 1.1 is published as 1.0 (a draft is not sent for signing).
+    ''' </summary>
     Public Sub PointAtSigningService(data As String, signingUrl As String, apiKey As Guid)
         Dim document = XDocument.Load(data)
         For Each pair In {({"607", signingUrl}), ({"2718", "42"}), ({"2719", apiKey.ToString()})}
             document.Root.Element("settings").Elements("Value").Single(Function(v) v.Attribute("setting").Value = pair(0)).SetAttributeValue("value", pair(1))
+        Next
+        For Each version In document.Root.Descendants().Where(Function(e) CStr(e.Attribute("minorVersion")) = "1" AndAlso (CStr(e.Attribute("id")) = "1002" OrElse CStr(e.Attribute("id")) = "5003"))
+            version.SetAttributeValue("minorVersion", "0")
         Next
         document.Save(data)
     End Sub
@@ -622,7 +628,7 @@ End Module
 Public Module SigningTry
     Public Sub Run(explorer As Form)
         SelectBalanceSheet(explorer)
-        PressItem(explorer, "SignelectronicallyButtonItem")
+        PressItem(explorer, "RequestSigningButtonItem")
         Dim host As Form = Nothing
         Dim field = WaitForObjectForm(host)
         TypeIntoField(field, "_NameBox", "Anne Berg")
@@ -636,15 +642,14 @@ End Module
 
 ''' <summary>
 ''' External publishing: demo publishes the document Balance sheet on the file site Annual reports
-''' (the share menu's publish entry of the site), the external publishing tab lists it, and demo
+''' (the share menu's publish entry of the site), the external publishing tab lists it (its Search button), and demo
 ''' unpublishes it marked.
 ''' </summary>
 Public Module ExternalPublishTry
     Public Sub Run(explorer As Form)
         SelectBalanceSheet(explorer)
         Publish(explorer, "Annual reports")
-        PressItem(explorer, "EPButtonItem")
-        Dim list = CType(Member(explorer, "EPElementsExplorer"), Global.GartaNia.Client.UserInterface.Forms.ExternalPublish.ExternalPublishedElementsExplorer)
+        Dim list = OpenList(explorer)
         Dim rows = OnUi(explorer, Function() list.Items.ToList())
         Dim published = rows.Single().Element
         Dim file = published.Location.Replace("\"c, "/"c)
@@ -653,6 +658,14 @@ Public Module ExternalPublishTry
         PressItem(explorer, "EPUnpublishMarkedButtonItem")
         Console.WriteLine("after unpublishing: {0}, on the site: {1}", OnUi(explorer, Function() list.Items.Count), IO.File.Exists(file))
     End Sub
+
+    ''' <summary>The external publishing tab, its list shown with the filter's Search button.</summary>
+    Public Function OpenList(explorer As Form) As Global.GartaNia.Client.UserInterface.Forms.ExternalPublish.ExternalPublishedElementsExplorer
+        PressItem(explorer, "EPButtonItem")
+        UserInput.Press(CType(Member(Member(explorer, "ExternalPublishFilter"), "SearchButton"), Control))
+        Threading.Thread.Sleep(1500)
+        Return CType(Member(explorer, "EPElementsExplorer"), Global.GartaNia.Client.UserInterface.Forms.ExternalPublish.ExternalPublishedElementsExplorer)
+    End Function
 
     ''' <summary>The share menu's publish entry of the site, for the selected document.</summary>
     Public Sub Publish(explorer As Form, site As String)

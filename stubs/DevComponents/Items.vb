@@ -335,9 +335,9 @@ Namespace DevComponents.DotNetBar
             Return b
         End Function
 
-        ''' <summary>True when a click on the view should pop up the sub items instead of raising Click.</summary>
+        ''' <summary>True when a click on the view should pop up the sub items (shown, ShowSubItems) instead of raising Click.</summary>
         Protected Overridable Function PopsUpOnClick() As Boolean
-            Return SubItems.Count > 0 AndAlso TypeOf Me Is PopupItem AndAlso View IsNot Nothing
+            Return ShowSubItems AndAlso SubItems.Count > 0 AndAlso TypeOf Me Is PopupItem AndAlso View IsNot Nothing
         End Function
 
         Protected Sub ViewClicked(sender As Object, e As EventArgs)
@@ -374,6 +374,8 @@ Namespace DevComponents.DotNetBar
                 If s.Visible Then mi.DropDownItems.AddRange(s.CreateMenuItems())
             Next
             AddHandler mi.Click, Sub(sender, e) If SubItems.Count = 0 Then RaiseClick()
+            ' The sub menu opens beside its menu, on the left where the screen's edge leaves no room on the right (Mono pushes it back over its entry).
+            AddHandler mi.DropDownOpened, Sub(sender, e) If mi.Owner IsNot Nothing AndAlso mi.DropDown.Left < mi.Owner.Right Then mi.DropDown.Left = mi.Owner.Left - mi.DropDown.Width
             Return mi
         End Function
 
