@@ -483,7 +483,7 @@ Public Class AddinTests
     ''' <summary>Behind the licence checks, EnabledSigningTypes set to signingTypes: button files "Lease agreement" as published 3.0 and leaves mode in demo's recently used list.</summary>
     Private Sub PublishesForSigning(signingTypes As Integer, button As String, mode As String)
         _behindLicence = True
-        ChangeData(Sub(store) store.Root.Element("settings").Add(New XElement("Value", New XAttribute("setting", 1167), New XAttribute("value", signingTypes), New XAttribute("userValue", ""), New XAttribute("allowUserSetting", 0))))
+        ChangeData(Sub(store) store.Root.Element("settings").Elements("Value").Single(Function(v) CStr(v.Attribute("setting")) = "1167").SetAttributeValue("value", signingTypes))
         Dim output = RunHost("--word", "--open", _leaseAgreement, "--login", Account, Password, button)
         Assert.Contains("Click """ & button & """: OnClick raised" & vbLf & "Documents open in Word: 0", output)
         Dim records = LoadData().Root.Element("records")
