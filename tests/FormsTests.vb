@@ -76,7 +76,7 @@ Public Module FormsTry
         UserInput.TypeInto(boxes("Details"), "Room 12")
         UserInput.Press(save)
         Threading.Thread.Sleep(1500)
-        Console.WriteLine("saved empty: " & Not OnUi(host, Function() host.Visible) & ", " &
+        Console.WriteLine("saved empty: " & (Not OnUi(host, Function() host.Visible)) & ", " &
                           OnUi(host, Function() CType(Member(design, "DocumentBaseErrorProvider"), Windows.Forms.ErrorProvider).GetError(boxes("Subject"))))
         UserInput.TypeInto(boxes("Subject"), "Broken window")
         UserInput.Press(save)

@@ -6,7 +6,7 @@
 ' and as a node under its parent in the tree, renamed and deleted there (in use while it holds form data or nodes);
 ' a form is deleted or made the default of its type. The forms a user fills in (the new workflow form button) are
 ' the Form records of their type, their fields the Field records of the form (formId); filled-in form data
-' (WFForm.FormData, its values in customData) is kept as FormData records.
+' (WFForm.FormData, its values in customData) is kept as FormData records, listed in the explorer grid under their form folder.
 Partial Public Class JobHandler
 
     ''' <summary>
@@ -65,6 +65,24 @@ Partial Public Class JobHandler
     End Function
 
     Private Const NODETYPE_FORMFOLDER As Integer = 52
+    Private Const NODETYPE_FORMDATA As Integer = 55
+
+    ''' <summary>The form data kept in the form folder, as the explorer grid's FormData items (named after their form).</summary>
+    Private Function FormDataItems(ByVal parentId As Integer, ByVal parentType As Integer) As IEnumerable(Of XElement)
+        If parentType <> NODETYPE_FORMFOLDER Then Return Enumerable.Empty(Of XElement)()
+        Return _Data.Records("FormData").Where(Function(r) CStr(r.Attribute("parentId")) = parentId.ToString()).Select(
+            Function(r)
+                Dim form As XElement = _Data.FindRecord("Form", "id", CStr(r.Attribute("formId")))
+                Dim name As String = If(Value(r, "name", ""), "")
+                If name.Length = 0 Then name = Value(form, "label", "")
+                Return New XElement("FormData", New XAttribute("id", CStr(r.Attribute("formDataId"))), New XAttribute("type", NODETYPE_FORMDATA), New XAttribute("displayName", name),
+                    New XAttribute("parentId", parentId), New XAttribute("parentType", parentType),
+                    New XAttribute("created", Value(r, "created", NO_DATE)), New XAttribute("createdById", Value(r, "createdBy", "0")), New XAttribute("createdByName", Value(r, "createdByName", "")),
+                    New XAttribute("lastEdited", Value(r, "lastEdited", NO_DATE)), New XAttribute("lastEditedById", Value(r, "lastEditedBy", "0")), New XAttribute("lastEditedByName", Value(r, "lastEditedByName", "")),
+                    New XAttribute("deletedByName", ""), New XAttribute("customData", Value(r, "customData", "")), New XAttribute("fileId", Value(r, "fileId", "0")),
+                    New XAttribute("formName", Value(form, "name", "")))
+            End Function)
+    End Function
 
     ''' <summary>Saves the form folder (a new one gets the next id of the tree's form folders and its node); its id.</summary>
     Private Function SaveFormFolder(ByVal folder As XElement, ByVal caller As CallContext) As Integer

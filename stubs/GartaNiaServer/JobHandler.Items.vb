@@ -1,5 +1,5 @@
 ' Stands in for the job of the GartaNia application server that fills the client's explorer grid: the
-' items (organisation units and their folders, files, file folders, documents) under a parent of the
+' items (organisation units and their folders, files, file folders, documents, form folders and their form data) under a parent of the
 ' tree, each written as the HierarchyItem element the client's OrganizationItem.FromXml reads, from
 ' the data file's tree nodes and the records of files and documents.
 Partial Public Class JobHandler
@@ -15,7 +15,7 @@ Partial Public Class JobHandler
                 Dim parentId As Integer = CInt(P_(p, "parentId"))
                 Dim parentType As Integer = CInt(P_(p, "parentType"))
                 Return ListAnswer(_Data.Nodes.Where(Function(n) IsChildOf(n, parentId, parentType)).Select(Function(n) HierarchyItem(n)).Where(Function(i) i IsNot Nothing).
-                                  Concat(ShortcutAndRecycleBinItems(parentId, parentType, caller)))
+                                  Concat(FormDataItems(parentId, parentType)).Concat(ShortcutAndRecycleBinItems(parentId, parentType, caller)))
         End Select
         Return Nothing
     End Function
@@ -43,6 +43,9 @@ Partial Public Class JobHandler
             Case NODETYPE_DOCUMENT.ToString()
                 kind = "Document"
                 record = _Data.FindRecord("Document", "id", CStr(node.Attribute("id")))
+            Case NODETYPE_FORMFOLDER.ToString()
+                kind = "FormFolder"
+                record = _Data.FindRecord("FormFolder", "formFolderId", CStr(node.Attribute("id")))
             Case NODETYPE_FAVOURITEFOLDER
                 kind = "FavouriteFolder"
                 record = _Data.FindRecord("FavouriteFolder", "favouriteFolderId", CStr(node.Attribute("id")))
@@ -76,6 +79,9 @@ Partial Public Class JobHandler
                 Dim holder As XElement = _Data.FindUser("userId", If(CStr(node.Attribute("checkedoutto")), "0"))
                 If holder IsNot Nothing Then item.Add(New XElement("checkedOutTo", New XAttribute("userId", CStr(holder.Attribute("userId"))), New XAttribute("displayName", CStr(holder.Attribute("userName"))),
                                                                     New XAttribute("account", CStr(holder.Attribute("account"))), New XAttribute("domain", CStr(holder.Attribute("domain")))))
+            Case "FormFolder"
+                item.Add(New XAttribute("fileId", CStr(node.Attribute("FileID"))), New XAttribute("description", Value(record, "description", "")),
+                         New XAttribute("fileStatusId", CStr(node.Attribute("fileStatusId"))), New XAttribute("parentFileIsLocked", CStr(node.Attribute("parentFileIsLocked"))))
             Case "FavouriteFolder"
                 item.Add(New XAttribute("tableId", Value(record, "tableId", "0")))
                 item.SetAttributeValue("createdById", Value(record, "userId", "0"))

@@ -442,7 +442,12 @@ Namespace UserInterface.OU
         Private Sub OUTreeExplorerDataGridView_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles OUTreeExplorerDataGridView.CellDoubleClick
             Dim item As OUItem = GetOuItemByRowIndex(e.RowIndex)
             If item IsNot Nothing AndAlso CanGenerateEvent Then
-                RaiseEvent OUGridDoubleClick(item)
+                ' Form data opens its form again (the main window's job for the selected item).
+                If item.Type = NodeType.FormData Then
+                    Common.MyApplication.ExplorerManager.EditSelectedInExplorerItems()
+                Else
+                    RaiseEvent OUGridDoubleClick(item)
+                End If
             End If
         End Sub
 

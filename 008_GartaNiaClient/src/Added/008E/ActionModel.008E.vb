@@ -35,7 +35,7 @@ Namespace ActionModel
                 Dim result As System.Windows.Forms.DialogResult = CommonFunctions.OpenGartaniaObjectDocument(design.Key, design, Client.Label.GetLabelIfIsLabel(formData.Form.Label))
                 If result = System.Windows.Forms.DialogResult.OK Then
                     ActionId = formData.FormDataId
-                    If Tree IsNot Nothing Then ActionTree.RefreshChildren(Tree, formData.ParentId, formData.ParentType)
+                    DocumentAction.ShowResultOf(Me, formData.ParentId, formData.ParentType)
                 End If
                 Return result
             End Using
