@@ -37,7 +37,7 @@ End Class
 ''' <summary>
 ''' The forms explorer, opened from the administration panel: its tree's form folders, and the forms
 ''' of a folder in its grid when the folder is selected, one of them deleted there. Then a new form folder in the file 2026-0001 Office lease
-''' (the New items menu), a form filled in there and opened again, and form folders deleted from the tree.
+''' (the New items menu), a form filled in there and opened again, and form folders deleted from the file's list.
 ''' </summary>
 Public Module FormsTry
     Public Sub Run(explorer As Windows.Forms.Form)
@@ -93,12 +93,11 @@ Public Module FormsTry
         UserInput.Press(OnUi(host, Function() AllControls(host).OfType(Of Windows.Forms.Button)().First()))
         Threading.Thread.Sleep(2000)
 
-        ' The form folders deleted from the tree (the ribbon's Delete button): Applications holds the form data,
+        ' The form folders deleted from the file's list (the ribbon's Delete button): Applications holds the form data,
         ' so the client refuses with its message; an empty new one, Drafts, is deleted.
-        Console.WriteLine("delete Applications: " & DeleteFormFolder(explorer, applications))
-        ClickNode(lease)
+        Console.WriteLine("delete Applications: " & DeleteFormFolder(explorer, lease, "Applications"))
         NewFormFolder(explorer, "Drafts")
-        Console.WriteLine("delete Drafts: " & DeleteFormFolder(explorer, OpenChild(lease, "Drafts")))
+        Console.WriteLine("delete Drafts: " & DeleteFormFolder(explorer, lease, "Drafts"))
         ExpandNode(lease)
         Console.WriteLine("children of 2026-0001 Office lease after the deletes: " & AgendaMoreTry.NodeNames(explorer, lease))
     End Sub
@@ -113,9 +112,15 @@ Public Module FormsTry
         Threading.Thread.Sleep(4000)
     End Sub
 
-    ''' <summary>Deletes the form folder node with the ribbon's Delete button (the node clicked in the tree), confirming; the client's message after the confirmation.</summary>
-    Private Function DeleteFormFolder(explorer As Windows.Forms.Form, node As DevComponents.AdvTree.Node) As String
-        ClickNode(node)
+    ''' <summary>
+    ''' Deletes the form folder with the ribbon's Delete button, its row clicked in the list of its parent (the parent's
+    ''' node clicked in the tree), confirming; the client's message after the confirmation.
+    ''' </summary>
+    Private Function DeleteFormFolder(explorer As Windows.Forms.Form, parent As DevComponents.AdvTree.Node, name As String) As String
+        ClickNode(parent)
+        Threading.Thread.Sleep(1500)
+        Dim grid = CType(Member(Member(explorer, "OUTreeExplorer"), "OUTreeExplorerDataGridView"), Windows.Forms.DataGridView)
+        ClickRow(grid, OnUi(grid, Function() grid.Rows.Cast(Of Windows.Forms.DataGridViewRow)().First(Function(r) r.Cells.Cast(Of Windows.Forms.DataGridViewCell)().Any(Function(c) Convert.ToString(c.Value) = name)).Index))
         PressItem(explorer, "DeleteButtonItem")
         AnswerMessage("Yes")
         Threading.Thread.Sleep(2000)

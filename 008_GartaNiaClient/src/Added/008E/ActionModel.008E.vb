@@ -98,7 +98,7 @@ Namespace ActionModel
                     If Not AskName(folder, Client.Label.GetLabel("@General_NewFormFolder")) Then Return System.Windows.Forms.DialogResult.Cancel
                     CurrentFormFolder = folder
                     ActionId = folder.FormFolderId
-                    ActionTree.RefreshChildren(Tree, Id, Type)
+                    DocumentAction.ShowResultOf(Me, Id, Type)
                 Case Global.GartaNia.Fundamentals.Enums.Job.FormFolderAction
                     folder = If(CurrentFormFolder, Global.GartaNia.Fundamentals.Model.WFForm.FormFolder.LoadById(provider, Id))
                     If folder Is Nothing OrElse Not AskName(folder, Client.Label.GetLabel("@General_FormFolder")) Then Return System.Windows.Forms.DialogResult.Cancel
@@ -121,7 +121,7 @@ Namespace ActionModel
                         Global.GartaNia.Fundamentals.Model.WFForm.FormFolder.Delete(provider, formFolderId)
                     Next
                     ActionId = Id
-                    ActionTree.RefreshChildren(Tree, ParentId, ParentType)
+                    DocumentAction.ShowResultOf(Me, ParentId, ParentType)
                 Case Else
                     Return System.Windows.Forms.DialogResult.Cancel
             End Select
