@@ -66,7 +66,8 @@ Public Module FormsTry
         Dim applications = OpenChild(lease, "Applications")
 
         ' A form filled in there (the new workflow form button's form): saved first with its mandatory
-        ' field empty, then filled in.
+        ' field empty, then filled in (the New document menu opened first).
+        PressItem(explorer, "NewDocumentButton")
         PressSubItem(explorer, "NewWorkflowFormButtonItem", "Request")
         Dim host = ExplorerTry.WaitForForm("DocumentBaseHost")
         Threading.Thread.Sleep(1000)

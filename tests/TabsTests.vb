@@ -203,10 +203,11 @@ Public Module TabsTry
         Threading.Thread.Sleep(1500)
     End Sub
 
-    ''' <summary>Clicks the sub item (by its text) of the menu button of that name, whose menu is opened first (and the menu it lies in).</summary>
+    ''' <summary>Clicks the sub item (by its text) of the menu button of that name, whose menu is opened first.</summary>
     Public Sub PressSubItem(explorer As Form, name As String, text As String)
         Dim button = CType(Member(explorer, name), DevComponents.DotNetBar.ButtonItem)
-        PressShown(explorer, button)
+        UserInput.Press(button)
+        Threading.Thread.Sleep(1000)
         UserInput.Press(OnUi(explorer, Function() button.SubItems.Cast(Of DevComponents.DotNetBar.BaseItem)().First(Function(i) i.Text = text)))
         Threading.Thread.Sleep(1500)
     End Sub
