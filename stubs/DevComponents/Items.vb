@@ -335,9 +335,9 @@ Namespace DevComponents.DotNetBar
             Return b
         End Function
 
-        ''' <summary>True when a click on the view should pop up the sub items (shown, ShowSubItems) instead of raising Click.</summary>
+        ''' <summary>True when a click on the view should pop up the sub items (shown, ShowSubItems, or a window's application button) instead of raising Click.</summary>
         Protected Overridable Function PopsUpOnClick() As Boolean
-            Return ShowSubItems AndAlso SubItems.Count > 0 AndAlso TypeOf Me Is PopupItem AndAlso View IsNot Nothing
+            Return (ShowSubItems OrElse TypeOf Me Is ApplicationButton) AndAlso SubItems.Count > 0 AndAlso TypeOf Me Is PopupItem AndAlso View IsNot Nothing
         End Function
 
         Protected Sub ViewClicked(sender As Object, e As EventArgs)
