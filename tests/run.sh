@@ -9,6 +9,9 @@ MONO_IOMAP=all xvfb-run -a -s "-screen 0 1280x900x24" mono "$runner" tests/bin/D
 python3 - <<'PY'
 import xml.etree.ElementTree as ET
 a = ET.parse("tests/results.xml").getroot().find("assembly")
+for t in a.iter("test"):
+    if t.get("result") == "Fail":
+        print("FAILED:", t.get("name"), "-", (t.findtext("failure/message") or "")[:400].replace("\n", " "))
 print(f"{int(a.get('passed'))} passed, {int(a.get('failed')) + int(a.get('errors', 0))} failed, {a.get('skipped')} skipped")
 PY
 exit $rc
