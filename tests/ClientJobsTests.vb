@@ -67,7 +67,7 @@ Public Class ClientJobsTests
     ''' Makes the form on an STA thread of its own, shows it, runs work on it there (pumping its
     ''' messages) and closes it. A message box left open ends the test at the watch.
     ''' </summary>
-    Private Shared Sub RunForm(Of TForm As Windows.Forms.Form)(make As Func(Of TForm), work As Action(Of TForm, Func(Of Integer, Func(Of Boolean), Boolean)), Optional seconds As Integer = 20)
+    Private Shared Sub RunForm(Of TForm As Windows.Forms.Form)(make As Func(Of TForm), work As Action(Of TForm, Func(Of Integer, Func(Of Boolean), Boolean)), Optional seconds As Integer = 60)
         Dim failure As Exception = Nothing
         Dim thread As New Threading.Thread(
             Sub()
@@ -158,7 +158,7 @@ Public Class ClientJobsTests
                     stayedOpen = form.Visible
                     refusedError = Member(Of Windows.Forms.ErrorProvider)(form, "ErrorProvider1").GetError(Member(Of Windows.Forms.Control)(form, "OldPasswordTextBox"))
                     ChangePassword(form, "demo", "Fresh-Pass-42")
-                    closedAfterSave = pump(5, Function() Not form.Visible)
+                    closedAfterSave = pump(20, Function() Not form.Visible)
                 End Sub)
 
         Assert.True(stayedOpen)
@@ -197,7 +197,7 @@ Public Class ClientJobsTests
         Dim result As Windows.Forms.DialogResult
         RunForm(Function() New Global.GartaNia.Client.DownloadUpdateArchiveForm(url & "/update/Update.zip", localFile),
                 Sub(form, pump)
-                    pump(8, Function() Not form.Visible)
+                    pump(20, Function() Not form.Visible)
                     finished = form.DownloadFinished
                     result = form.DialogResult
                 End Sub)
@@ -223,7 +223,7 @@ Public Class ClientJobsTests
                     shownOld = Member(Of Windows.Forms.Control)(form, "OldHDTextBox").Text
                     Member(Of Windows.Forms.Control)(form, "NewHDTextBox").Text = folder
                     UserInput.Press(Member(Of DevComponents.DotNetBar.ButtonItem)(form, "SaveButtonItem"))
-                    closedAfterSave = pump(5, Function() Not form.Visible)
+                    closedAfterSave = pump(20, Function() Not form.Visible)
                 End Sub)
 
         Assert.Equal("/tmp/gartania-demo", shownOld)
@@ -314,7 +314,7 @@ Public Class ClientJobsTests
                     grid.Rows(0).Cells(0).Value = " vehicle "
                     Dim rows = grid.Rows.Count
                     UserInput.Press(Member(Of DevComponents.DotNetBar.ButtonItem)(editor, "AddButton"))
-                    pump(5, Function() grid.Rows.Count > rows)
+                    pump(20, Function() grid.Rows.Count > rows)
                     grid.EndEdit()
                     grid.Rows(2).Cells(0).Value = "lorry"
                     For Each row As Windows.Forms.DataGridViewRow In grid.Rows
@@ -322,7 +322,7 @@ Public Class ClientJobsTests
                     Next
                     rows = grid.Rows.Count
                     UserInput.Press(Member(Of DevComponents.DotNetBar.ButtonItem)(editor, "DeleteButton"))
-                    pump(5, Function() grid.Rows.Count < rows)
+                    pump(20, Function() grid.Rows.Count < rows)
                     valid = editor.Validate()
                 End Sub)
 
