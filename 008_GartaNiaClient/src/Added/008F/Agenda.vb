@@ -231,6 +231,8 @@ Namespace UserInterface.Agenda
                 form.Controls.Add(New System.Windows.Forms.Label() With {.Dock = DockStyle.Top, .Text = Client.Label.GetLabel(CStr(fields(index)))})
             Next
             form.Controls.Add(saveButton)
+            ' The base's title panel docks first, at the top: a Fill field then takes the room below it, not under it.
+            form.Controls("DocumentBaseTopPanel").SendToBack()
             AddHandler saveButton.Click, Sub(sender As Object, e As EventArgs) form.SaveAndClose()
         End Sub
     End Class
