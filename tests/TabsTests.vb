@@ -59,6 +59,7 @@ Public Class TabsTests
             Assert.Contains("meeting without a date: @General_FieldIsMandatory", output)
             Assert.Contains("tree after saving: Spring meeting, Board meeting", output)
             Assert.Contains("meetings of Board of directors: Spring meeting, Board meeting", output)
+            Assert.Contains("listed in the item's window: Balance sheet" & vbLf, output)
             Assert.Contains("items of Board meeting: Approval of the accounts", output)
             Assert.Contains("attached to Approval of the accounts: Balance sheet (xlsx)", output)
             Assert.DoesNotContain("failed", output)
@@ -493,6 +494,10 @@ Public Module AgendaTry
         ' Attach: the document is chosen in the tree of the picker.
         UserInput.Press(CType(Member(field, "_AttachButton"), Button))
         PickNode(ExplorerTry.WaitForForm("NodeSelectForm"), "Example Ltd", "Finance", "2026-0002 Annual accounts", "Balance sheet")
+        ' The chosen document is listed in the item's window, where the user clicks it.
+        Dim attachments = CType(Member(field, "_AttachmentsList"), ListBox)
+        UserInput.ClickAt(attachments, New Drawing.Point(10, OnUi(field, Function() attachments.ItemHeight \ 2)))
+        Console.WriteLine("listed in the item's window: " & OnUi(field, Function() attachments.Text))
         ClickChildButton(field, Global.GartaNia.Client.Label.GetLabel("@General_Save"))
         Threading.Thread.Sleep(2000)
         Dim items = Member(agendaExplorer, "AgendaItemsExplorer")
