@@ -182,6 +182,19 @@ Public Module FavouritesTry
     End Function
 End Module
 
+''' <summary>Lease agreement (its row in the grid) and the annual accounts file (its tree node) added to demo's favourites with Shift+Alt+F and listed by the favourites node.</summary>
+Public Module AddFavouritesTry
+    Public Sub Run(explorer As Form)
+        DocumentJobsTry.SelectDocument(explorer, "Lease agreement", ShortcutTry.OfficeLease)
+        UserInput.Keys("shift+alt+f")
+        Threading.Thread.Sleep(1000)
+        DocumentJobsTry.SelectNode(explorer, "Example Ltd", "Finance", "2026-0002 Annual accounts")
+        UserInput.Keys("shift+alt+f")
+        Threading.Thread.Sleep(1000)
+        Console.WriteLine("favourites: " & FavouritesTry.Favourites(explorer, "Annual accounts"))
+    End Sub
+End Module
+
 ''' <summary>demo's favourite folder, listed by the tree's favourites node, deleted from the favourites' list (the user confirms).</summary>
 Public Module DeleteFavouriteFolderTry
     Public Sub Run(explorer As Form)

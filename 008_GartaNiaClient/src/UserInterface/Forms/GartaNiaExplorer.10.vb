@@ -278,7 +278,7 @@ Partial Public Class GartaNiaExplorer
                         e.Handled = True
                         Exit Sub
 
-                    Case HotKey.HotKeyAction.AddToFavourites
+                    Case HotKey.HotKeyAction.AddSelectedItemToFavouriteFolder
 
                         HotKeyDown_AddFafouriteExecute()
                         e.Handled = True

@@ -405,6 +405,7 @@ Namespace UserInterface.Forms
             Me.SetImagesForButtonsRelatedToTabItems()
 
             ' set hotkeys for basic tabs
+            Model.HotKeys.HotKey.ReloadSettingAndUserPreferencesHotKeys(Common.MyApplication.Provider)
             SetHotKeys()
 
             Common.MyApplication.MainRibbon = MainRibbon
