@@ -16,15 +16,12 @@ Public Class DocumentShortcutTests
         Public Sub New()
             ' A stand-in started anew for each log-in (on the same data), so that the sessions of the
             ' log-ins before do not count as concurrent users.
-            ' demo's favourites in this copy: a favourite folder and the lease agreement (nothing a user clicks makes either:
-            ' the folder is made on a workspace node the data has none of, and the add-to-favourites key has no key by default).
+            ' demo's favourite folder in this copy (nothing a user clicks makes one: the folder is made on a workspace node the data has none of).
             Dim document = XDocument.Load(Data)
             document.Root.Element("records").Add(New XElement("FavouriteFolder", New XAttribute("favouriteFolderId", 1), New XAttribute("name", "Watch list"), New XAttribute("parentId", -1),
-                                                              New XAttribute("tableId", 0), New XAttribute("userId", 1)),
-                                                 New XElement("FavouriteContent", New XAttribute("favouriteContentId", 1), New XAttribute("recordId", 1000), New XAttribute("tableId", 10),
-                                                              New XAttribute("favouriteFolderId", -1), New XAttribute("userId", 1)))
+                                                              New XAttribute("tableId", 0), New XAttribute("userId", 1)))
             document.Save(Data)
-            For Each job In {"CreateFileShortcut", "CreateDocumentShortcut", "DeleteDocumentShortcut", "RestoreDocument", "DeleteFavouriteFolder"}
+            For Each job In {"CreateFileShortcut", "CreateDocumentShortcut", "DeleteDocumentShortcut", "RestoreDocument", "AddFavourites", "DeleteFavouriteFolder"}
                 Dim port = ServerStandIn.FreePort()
                 Dim server = ServerStandIn.Start(port, Data, ServerStandIn.LogTo($"DocumentShortcutTests.{job}.server.log"))
                 Try
@@ -77,11 +74,19 @@ Public Class DocumentShortcutTests
     End Sub
 
     <Fact>
+    Public Sub AddFavourites_ByKeyListsTheDocumentAndTheFileUnderFavouritesWhereTheDocumentOpens()
+        Dim output = _Run.Output("AddFavourites")
+        Assert.Contains("favourites: documents of Favourites: Watch list, Lease agreement, 2026-0002 Annual accounts", output)
+        Assert.Contains("opened: Lease agreement.docx = Lease of the office premises", output)
+        Assert.Equal({"1000", "101"}, _Run.Records("FavouriteContent").Where(Function(c) CStr(c.Attribute("userId")) = "1" AndAlso CStr(c.Attribute("favouriteFolderId")) = "-1").Select(Function(c) CStr(c.Attribute("recordId"))))
+    End Sub
+
+    <Fact>
     Public Sub DeleteFavouriteFolder_RemovesTheFolderAndKeepsTheFavourites()
         Assert.Contains("favourites: documents of Favourites: Watch list, Lease agreement", _Run.Output("DeleteFavouriteFolder"))
-        Assert.Contains("folder deleted: documents of Favourites: Lease agreement" & vbLf, _Run.Output("DeleteFavouriteFolder").Replace(vbCr, ""))
+        Assert.Contains("folder deleted: documents of Favourites: Lease agreement, 2026-0002 Annual accounts" & vbLf, _Run.Output("DeleteFavouriteFolder").Replace(vbCr, ""))
         Assert.Empty(_Run.Records("FavouriteFolder"))
-        Assert.Single(_Run.Records("FavouriteContent"))
+        Assert.Equal(2, _Run.Records("FavouriteContent").Count())
     End Sub
 End Class
 
@@ -182,7 +187,7 @@ Public Module FavouritesTry
     End Function
 End Module
 
-''' <summary>Lease agreement (its row in the grid) and the annual accounts file (its tree node) added to demo's favourites with Shift+Alt+F and listed by the favourites node.</summary>
+''' <summary>Lease agreement (its row in the grid) and the annual accounts file (its tree node) added to demo's favourites with Shift+Alt+F, listed by the favourites node, and the document shown from there.</summary>
 Public Module AddFavouritesTry
     Public Sub Run(explorer As Form)
         DocumentJobsTry.SelectDocument(explorer, "Lease agreement", ShortcutTry.OfficeLease)
@@ -192,6 +197,9 @@ Public Module AddFavouritesTry
         UserInput.Keys("shift+alt+f")
         Threading.Thread.Sleep(1000)
         Console.WriteLine("favourites: " & FavouritesTry.Favourites(explorer, "Annual accounts"))
+        DocumentJobsTry.SelectDocument(explorer, "Lease agreement", "Favourites")
+        DocumentJobsTry.Click(explorer, "ShowVersionButtonItem")
+        Console.WriteLine("opened: " & DocumentJobsTry.WaitForText(AddressOf DocumentJobsTry.OpenedFiles, "Lease agreement"))
     End Sub
 End Module
 
