@@ -166,3 +166,21 @@ Public Module SearchTabTry
         UserInput.Keys("Return")
     End Sub
 End Module
+
+''' <summary>Works the saved searches of the search tab with the mouse: lists them, double-clicks one and prints the hits its search lists.</summary>
+Public Module SavedSearchTry
+
+    Public Sub Run(explorer As Form)
+        SearchMessages.Answer(explorer)
+        DocumentJobsTry.Click(explorer, "SearchButtonItem", "SearchListAllButtonItem")
+        Dim grid = CType(Member(Member(explorer, "AllSearches"), "Grid"), DataGridView)
+        Dim names = QuickSearchTry.WaitUntil(explorer, Function() If(grid.Rows.Count = 0, Nothing, String.Join(", ", grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)))))
+        Console.WriteLine("all my searches: " & names)
+        ScreenSteps.ClickRow(grid, Array.IndexOf(names.Split({", "}, StringSplitOptions.None), "Edited since November"), True)
+        Console.WriteLine("saved search 'Edited since November': " & QuickSearchTry.WaitUntil(explorer, Function()
+                                                                                                            Dim list As Object = Member(explorer, "_ListSearchResults")
+                                                                                                            If list Is Nothing OrElse Not CType(list, Control).Visible OrElse list.OUItemListBindingSource.Count = 0 Then Return Nothing
+                                                                                                            Return String.Join(", ", Enumerable.Range(0, CInt(list.OUItemListBindingSource.Count)).Select(Function(i) CStr(list.GetOuItemByRowIndex(i).ItemName))) & " (" & CStr(list.OUTreeExplorerDataGridView.Rows.Count) & " rows)"
+                                                                                                        End Function))
+    End Sub
+End Module

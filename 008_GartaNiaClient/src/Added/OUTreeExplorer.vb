@@ -395,6 +395,9 @@ Namespace UserInterface.OU
                     OUItemList.Add(OUItem.ConvertItemToOUItem(found, Resolution, ExplorerTypeEnum.SearchResults, Nothing))
                 Next
             End If
+            ' The main window unbinds the list before a search (CleanSearchResults): the found items are bound again.
+            OUItemListBindingSource.DataSource = OUItemList
+            OUTreeExplorerDataGridView.DataSource = OUItemListBindingSource
             IsSearchResults = True
             If refreshGrid Then
                 Me.RefreshGrid()

@@ -845,12 +845,12 @@ Namespace UserInterface.Search
             Next
         End Sub
 
-        ''' <summary>A double-clicked saved search opens in the search tab's filter panel (the main window's EditSearchCriteria).</summary>
+        ''' <summary>A double-clicked saved search runs, its filters in the search tab's filter panel and its hits listed (the main window's ExecuteSearchBySearchCriteria).</summary>
         Private Sub Grid_CellDoubleClick(sender As Object, e As System.Windows.Forms.DataGridViewCellEventArgs)
             Dim grid As System.Windows.Forms.DataGridView = CType(sender, System.Windows.Forms.DataGridView)
             If e.RowIndex < 0 OrElse e.RowIndex >= grid.Rows.Count Then Return
             Dim criteria As Global.GartaNia.Fundamentals.Model.SearchCriteria = TryCast(grid.Rows(e.RowIndex).Tag, Global.GartaNia.Fundamentals.Model.SearchCriteria)
-            If criteria IsNot Nothing Then My.MyApplication.ExplorerManager.EditSearchCriteria(criteria)
+            If criteria IsNot Nothing Then My.MyApplication.ExplorerManager.ExecuteSearchBySearchCriteria(criteria, True)
         End Sub
 
         ''' <summary>The searches selected in grid, in the order of the rows.</summary>

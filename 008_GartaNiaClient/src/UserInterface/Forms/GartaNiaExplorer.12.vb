@@ -1,4 +1,4 @@
-Imports CommonEnums
+﻿Imports CommonEnums
 Imports GartaNia.Client.ActionModel.MixedObjectsAction
 Imports GartaNia.Client.UserInterface.BaseClasses
 Imports GartaNia.Fundamentals.Entities
@@ -293,6 +293,8 @@ Namespace UserInterface.Forms
         ''' </summary>
         Public Sub HideExplorerInDocumentArea(ByVal currentControl As Control)
             If currentControl IsNot Nothing Then
+                ' The control shown goes first: Mono's TableLayoutPanel gives a shared cell to the first of its controls, hidden or not.
+                If DocumentAreaTableLayoutPanel.Controls.Contains(currentControl) Then DocumentAreaTableLayoutPanel.Controls.SetChildIndex(currentControl, 0)
                 For Each c As Control In DocumentAreaTableLayoutPanel.Controls
                     If c IsNot currentControl AndAlso c IsNot ViewBar AndAlso c IsNot TopTableLayoutPanel AndAlso c IsNot ParentFileControl AndAlso c IsNot BackForwardNavigationControl AndAlso c IsNot LayoutControlForViewBarAndCrumbBar Then
                         c.Hide()
