@@ -24,6 +24,19 @@ Public Class SearchTests
     End Sub
 
     <Fact>
+    Public Sub SavedSearch_DoubleClickedInTheListOfAllMySearches_RunsAndListsItsHits()
+        Dim port = ServerStandIn.FreePort()
+        Dim server = ServerStandIn.Start(port, ServerStandIn.CopyData(), ServerStandIn.LogTo("SearchTests.server.log"))
+        Try
+            Dim output = ExplorerTry.RunInOwnProcess(port, "SavedSearch")
+            Assert.Contains("all my searches: Edited since November", output)
+            Assert.Contains("saved search 'Edited since November': Lease agreement, Balance sheet, Draft lease amendment (3 rows)", output)
+        Finally
+            If Not server.HasExited Then server.Kill()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub SearchTab_FindsAChangedDocumentByItsNewTitle_AndRefusesAnInvalidText()
         Dim port = ServerStandIn.FreePort()
         Dim data = ServerStandIn.CopyData()
@@ -176,7 +189,10 @@ Public Module SavedSearchTry
         Dim grid = CType(Member(Member(explorer, "AllSearches"), "Grid"), DataGridView)
         Dim names = QuickSearchTry.WaitUntil(explorer, Function() If(grid.Rows.Count = 0, Nothing, String.Join(", ", grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)))))
         Console.WriteLine("all my searches: " & names)
-        ScreenSteps.ClickRow(grid, Array.IndexOf(names.Split({", "}, StringSplitOptions.None), "Edited since November"), True)
+        ' The user picks the search, then double-clicks it.
+        Dim index = Array.IndexOf(names.Split({", "}, StringSplitOptions.None), "Edited since November")
+        ScreenSteps.ClickRow(grid, index)
+        ScreenSteps.ClickRow(grid, index, True)
         Console.WriteLine("saved search 'Edited since November': " & QuickSearchTry.WaitUntil(explorer, Function()
                                                                                                             Dim list As Object = Member(explorer, "_ListSearchResults")
                                                                                                             If list Is Nothing OrElse Not CType(list, Control).Visible OrElse list.OUItemListBindingSource.Count = 0 Then Return Nothing
