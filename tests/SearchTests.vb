@@ -5,8 +5,8 @@ Imports System.Windows.Forms
 ' The client's search in its main window (GartaNiaExplorer behind the licence checks, ExplorerTry)
 ' against the application-server stand-in, which evaluates each search against its data: the quick
 ' search box, the quick search window (by number, by title) and the address book's search; the search
-' tab with its detailed result list and an invalid search text (the saved searches lie out of reach under
-' Mono: README, the client's search).
+' tab with its detailed result list and an invalid search text; a saved search of "list all my searches"
+' double-clicked, run and its hits listed.
 Public Class SearchTests
 
     <Fact>
