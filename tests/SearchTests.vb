@@ -5,8 +5,8 @@ Imports System.Windows.Forms
 ' The client's search in its main window (GartaNiaExplorer behind the licence checks, ExplorerTry)
 ' against the application-server stand-in, which evaluates each search against its data: the quick
 ' search box, the quick search window (by number, by title) and the address book's search; the search
-' tab with its detailed result list and an invalid search text (the saved searches lie out of reach under
-' Mono: README, the client's search).
+' tab with its detailed result list and an invalid search text; a saved search of "list all my searches"
+' double-clicked, run and its hits listed.
 Public Class SearchTests
 
     <Fact>
@@ -18,6 +18,19 @@ Public Class SearchTests
             Assert.Contains("search box 'lease': Lease agreement", output)
             Assert.Contains("file number '2026-0002': 2026-0002 Annual accounts", output)
             Assert.Contains("address book 'Dahl': Karen Dahl", output)
+        Finally
+            If Not server.HasExited Then server.Kill()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SavedSearch_DoubleClickedInTheListOfAllMySearches_RunsAndListsItsHits()
+        Dim port = ServerStandIn.FreePort()
+        Dim server = ServerStandIn.Start(port, ServerStandIn.CopyData(), ServerStandIn.LogTo("SearchTests.server.log"))
+        Try
+            Dim output = ExplorerTry.RunInOwnProcess(port, "SavedSearch")
+            Assert.Contains("all my searches: Edited since November", output)
+            Assert.Contains("saved search 'Edited since November': Lease agreement, Balance sheet, Draft lease amendment (3 rows)", output)
         Finally
             If Not server.HasExited Then server.Kill()
         End Try
@@ -164,5 +177,26 @@ Public Module SearchTabTry
     Private Sub SearchFor(panel As Control, text As String)
         UserInput.TypeInto(CType(Member(panel, "_SearchTextBox"), Control), text)
         UserInput.Keys("Return")
+    End Sub
+End Module
+
+''' <summary>Works the saved searches of the search tab with the mouse: lists them, double-clicks one and prints the hits its search lists.</summary>
+Public Module SavedSearchTry
+
+    Public Sub Run(explorer As Form)
+        SearchMessages.Answer(explorer)
+        DocumentJobsTry.Click(explorer, "SearchButtonItem", "SearchListAllButtonItem")
+        Dim grid = CType(Member(Member(explorer, "AllSearches"), "Grid"), DataGridView)
+        Dim names = QuickSearchTry.WaitUntil(explorer, Function() If(grid.Rows.Count = 0, Nothing, String.Join(", ", grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)))))
+        Console.WriteLine("all my searches: " & names)
+        ' The user picks the search, then double-clicks it.
+        Dim index = Array.IndexOf(names.Split({", "}, StringSplitOptions.None), "Edited since November")
+        ScreenSteps.ClickRow(grid, index)
+        ScreenSteps.ClickRow(grid, index, True)
+        Console.WriteLine("saved search 'Edited since November': " & QuickSearchTry.WaitUntil(explorer, Function()
+                                                                                                            Dim list As Object = Member(explorer, "_ListSearchResults")
+                                                                                                            If list Is Nothing OrElse Not CType(list, Control).Visible OrElse list.OUItemListBindingSource.Count = 0 Then Return Nothing
+                                                                                                            Return String.Join(", ", Enumerable.Range(0, CInt(list.OUItemListBindingSource.Count)).Select(Function(i) CStr(list.GetOuItemByRowIndex(i).ItemName))) & " (" & CStr(list.OUTreeExplorerDataGridView.Rows.Count) & " rows)"
+                                                                                                        End Function))
     End Sub
 End Module
