@@ -1,4 +1,4 @@
-﻿Imports CommonEnums
+Imports CommonEnums
 Imports GartaNia.Client.ActionModel.MixedObjectsAction
 Imports GartaNia.Client.UserInterface.BaseClasses
 Imports GartaNia.Fundamentals.Entities
