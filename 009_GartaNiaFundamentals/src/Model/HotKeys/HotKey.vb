@@ -1116,8 +1116,6 @@ Namespace Model.HotKeys
             <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
             ShowCurrentDocument = 96
             <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
-            AddToFavourites = 97
-            <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
             Send2Template = 98
             <HotKeyActionAttribute(ShortCut.None, CType(0, Images), True, True, False)>
             Send2ClipBoardAsLink = 99
