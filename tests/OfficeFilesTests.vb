@@ -115,6 +115,22 @@ Public Class OfficeFilesTests
         End Using
     End Sub
 
+    ''' <summary>019 behind the Aspose check: a short Word file of three pages made by page breaks (a line break stays a line) becomes three frames.</summary>
+    <Fact>
+    Public Sub TiffOfAWordFilePagedByBreaksHasAFrameAPage()
+        Dim docx = TempFile(".docx"), tiff = TempFile(".tiff")
+        WriteDocx(docx, New Body(New Paragraph(New Run(New Text("One"), New Break(), New Text("still one"), New Break With {.Type = BreakValues.Page}, New Text("Two"))),
+                                 New Paragraph(New Run(New Break With {.Type = BreakValues.Page})), New Paragraph(New Run(New Text("Three")))))
+        Dim converter As New TiffCreationFunctions.ToTiffConverter(Nothing)
+        BehindTheAsposeCheck(Sub()
+                                 converter.CheckLicense()
+                                 Assert.True(converter.ConvertToTiff(docx, tiff))
+                             End Sub)
+        Using result = System.Drawing.Image.FromFile(tiff)
+            Assert.Equal(3, result.GetFrameCount(System.Drawing.Imaging.FrameDimension.Page))
+        End Using
+    End Sub
+
     ''' <summary>039's reports refuse where the Aspose licence refuses: nothing is written.</summary>
     <Fact>
     Public Sub PictureFolderReportStopsAtTheAsposeLicence()

@@ -106,8 +106,17 @@ Namespace Aspose
             Dim chars = CharsPerLine(width)
             Dim head = header.SelectMany(Function(l) Wrap(l, chars)).ToList()
             Dim foot = footer.SelectMany(Function(l) Wrap(l, chars)).ToList()
-            Dim all = body.SelectMany(Function(l) Wrap(l, chars)).ToList()
             Dim room = Math.Max(5, LinesPerPage(height) - head.Count - foot.Count)
+            Dim all As New List(Of String)
+            For Each line In body.SelectMany(Function(l) Wrap(l, chars))
+                ' A page break (form feed) fills the rest of the page with empty lines.
+                Dim parts = line.Split(ChrW(12))
+                all.Add(parts(0))
+                For Each rest In parts.Skip(1)
+                    all.AddRange(Enumerable.Repeat(String.Empty, (room - all.Count Mod room) Mod room))
+                    all.Add(rest)
+                Next
+            Next
             Dim pages As New List(Of PlainPage)
             Dim index As Integer = 0
             Do

@@ -449,6 +449,8 @@ Namespace Aspose.Words
                     sb.Append(el.InnerText)
                 ElseIf TypeOf el Is OxW.TabChar Then
                     sb.Append(vbTab)
+                ElseIf TypeOf el Is OxW.Break AndAlso DirectCast(el, OxW.Break).Type?.InnerText = "page" Then
+                    sb.Append(vbFormFeed)
                 ElseIf TypeOf el Is OxW.Break OrElse TypeOf el Is OxW.CarriageReturn Then
                     sb.Append(vbLf)
                 End If
