@@ -16,6 +16,7 @@ Namespace My
         <Global.System.Diagnostics.DebuggerStepThroughAttribute()> _
         Protected Overrides Sub OnCreateMainForm()
             Me.MainForm = New Global.GartaNia.Client.UserInterface.Forms.GartaNiaExplorer()
+            If IsHiddenMode Then SetMainWindow(Me.MainForm)
         End Sub
 
     End Class
