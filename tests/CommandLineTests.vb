@@ -31,6 +31,14 @@ Public Class CommandLineTests
         Assert.Equal("Twelve office chairs, delivered in March", Text.Encoding.UTF8.GetString(Convert.FromBase64String(CStr(content.Attribute("content")))))
     End Sub
 
+    ''' <summary>/hidden: the main window closed with its close button only hides, and the next start shows it again.</summary>
+    <Fact>
+    Public Sub HiddenStart_ClosingHidesTheMainWindowAndTheNextStartShowsIt()
+        Dim output = Start(ServerStandIn.CopyData(), "HiddenStart", "/hidden")
+        Assert.Contains("after the close: hidden, not closed", output)
+        Assert.Contains("after the next start: shown", output)
+    End Sub
+
     ''' <summary>The client started with arguments against a stand-in on data; what the job printed.</summary>
     Private Shared Function Start(data As String, job As String, ParamArray arguments As String()) As String
         Dim port = ServerStandIn.FreePort()
@@ -84,5 +92,32 @@ Public Module SendToStartTry
         While Not wizard.IsDisposed AndAlso DateTime.Now < stopAt
             Threading.Thread.Sleep(500)
         End While
+    End Sub
+End Module
+
+''' <summary>
+''' After the start with /hidden: the main window closed with its close button, then the client started once
+''' more as a user starts it (this assembly's start with /hidden, which hands its command line to the running
+''' client through the single-instance pipe and ends).
+''' </summary>
+Public Module HiddenStartTry
+    Public Sub Run(explorer As System.Windows.Forms.Form)
+        UserInput.CloseWindow(explorer)
+        Dim shown = Function() explorer.IsHandleCreated AndAlso ExplorerTry.OnUi(explorer, Function() explorer.Visible)
+        Dim stopAt = DateTime.Now.AddSeconds(30)
+        While shown() AndAlso DateTime.Now < stopAt
+            Threading.Thread.Sleep(500)
+        End While
+        Console.WriteLine("after the close: " & If(shown(), "shown", "hidden") & ", " & If(explorer.IsDisposed, "closed", "not closed"))
+        Dim info As New ProcessStartInfo("mono", $"""{GetType(ExplorerTry).Assembly.Location}"" next {Environment.GetCommandLineArgs()(2)} /hidden") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Using nextStart = Process.Start(info)
+            nextStart.StandardOutput.ReadToEndAsync()
+            If Not nextStart.WaitForExit(60000) Then nextStart.Kill()
+        End Using
+        stopAt = DateTime.Now.AddSeconds(30)
+        While Not shown() AndAlso DateTime.Now < stopAt
+            Threading.Thread.Sleep(500)
+        End While
+        Console.WriteLine("after the next start: " & If(shown(), "shown", "hidden"))
     End Sub
 End Module

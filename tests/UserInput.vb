@@ -61,6 +61,35 @@ Public NotInheritable Class UserInput
         If text <> "" Then Type(text)
     End Sub
 
+    ''' <summary>
+    ''' Clicks the close button of a window's title bar: the test's screen runs no window manager, so the
+    ''' test sends what a window manager sends on that click, WM_DELETE_WINDOW to the window's X window.
+    ''' </summary>
+    Public Shared Sub CloseWindow(window As Form)
+        Dim title = CStr(window.Invoke(New Func(Of Object)(Function() window.Text)))
+        Dim found As String
+        Using search = Process.Start(New ProcessStartInfo("xdotool", $"search --onlyvisible --name ""^{title}$""") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            found = search.StandardOutput.ReadToEnd().Split({ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries).First()
+            search.WaitForExit()
+        End Using
+        Dim display = XOpenDisplay(IntPtr.Zero)
+        Dim message As New XClientMessageEvent With {.Type = 33, .Window = New IntPtr(Long.Parse(found)), .Format = 32,
+            .MessageType = XInternAtom(display, "WM_PROTOCOLS", False), .Data0 = XInternAtom(display, "WM_DELETE_WINDOW", False)}
+        XSendEvent(display, message.Window, False, IntPtr.Zero, message)
+        XCloseDisplay(display)
+        Threading.Thread.Sleep(300)
+    End Sub
+
+    <Runtime.InteropServices.StructLayout(Runtime.InteropServices.LayoutKind.Sequential, Size:=192)>
+    Private Structure XClientMessageEvent
+        Public Type As Integer, Serial As IntPtr, SendEvent As Integer, Display As IntPtr, Window As IntPtr, MessageType As IntPtr, Format As Integer, Data0 As IntPtr
+    End Structure
+
+    Private Declare Function XOpenDisplay Lib "libX11.so.6" (name As IntPtr) As IntPtr
+    Private Declare Ansi Function XInternAtom Lib "libX11.so.6" (display As IntPtr, name As String, onlyIfExists As Boolean) As IntPtr
+    Private Declare Function XSendEvent Lib "libX11.so.6" (display As IntPtr, window As IntPtr, propagate As Boolean, mask As IntPtr, ByRef e As XClientMessageEvent) As Integer
+    Private Declare Function XCloseDisplay Lib "libX11.so.6" (display As IntPtr) As Integer
+
     ''' <summary>The screen point of control (its middle, or where in its client area) after asserting that a user can click there.</summary>
     Friend Shared Function PointOf(control As Control, where As Point?) As Point
         Return CType(control.Invoke(New Func(Of Object)(Function()
