@@ -4,10 +4,19 @@
 ' reads what the job printed and what the stand-in saved in its data file.
 Public Class AdministrationTests
 
-    Private Shared Function RunJob(job As String, ByRef data As XDocument) As String
+    Private Shared Function RunJob(job As String, ByRef data As XDocument, Optional serverLines As List(Of String) = Nothing, Optional prepare As Action(Of XDocument) = Nothing) As String
         Dim port = ServerStandIn.FreePort()
         Dim dataFile = ServerStandIn.CopyData()
-        Dim server = ServerStandIn.Start(port, dataFile, ServerStandIn.LogTo("AdministrationTests.server.log"))
+        If prepare IsNot Nothing Then
+            Dim copy = XDocument.Load(dataFile)
+            prepare(copy)
+            copy.Save(dataFile)
+        End If
+        Dim log = ServerStandIn.LogTo("AdministrationTests.server.log")
+        Dim server = ServerStandIn.Start(port, dataFile, Sub(line)
+                                                             log(line)
+                                                             If serverLines IsNot Nothing AndAlso line IsNot Nothing Then SyncLock serverLines : serverLines.Add(line) : End SyncLock
+                                                         End Sub)
         Try
             Dim output = ExplorerTry.RunInOwnProcess(port, job)
             data = XDocument.Load(dataFile)
@@ -149,6 +158,29 @@ Public Class AdministrationTests
         Assert.Contains("children of @General_Templates: Letters to customers | Contracts" & vbLf, output)
         Assert.Contains(Records(data, "TemplateFolder"), Function(r) CStr(r.Attribute("name")) = "Contracts" AndAlso CStr(r.Attribute("id")) = "2" AndAlso CStr(r.Attribute("parentId")) = "199")
         Assert.Contains(data.Root.Element("nodes").Elements("TemplateFolder"), Function(n) CStr(n.Attribute("name")) = "Letters to customers" AndAlso CStr(n.Attribute("nodeType")) = "210")
+    End Sub
+
+    ''' <summary>
+    ''' Issue 47: the client's start (demo signed on as this process's Windows account, which runs the update check)
+    ''' asks the stand-in where a newer client lies (ClientLocation), finds none and goes on; the active users, the
+    ''' noise list editor, the property change rules and the diagnostics show the data and save the edits.
+    ''' </summary>
+    <Fact>
+    Public Sub NoiseListRulesActiveUsersAndDiagnostics_ShowTheirDataAndSaveTheEditsAfterAStartThatAsksForTheClientLocation()
+        Dim data As XDocument = Nothing
+        Dim serverLines As New List(Of String)
+        Dim output = RunJob("AdministrationWindows@" & Environment.UserName, data, serverLines,
+                            Sub(copy) copy.Root.Element("users").Elements("account").Elements("User").Single(Function(u) CStr(u.Attribute("account")) = "demo").SetAttributeValue("account", Environment.UserName))
+        Assert.Contains("ClientLocation -> (none)", serverLines)
+        Assert.DoesNotContain(serverLines, Function(l) l.StartsWith("UNKNOWN METHOD"))
+        Assert.Contains("active users: 1" & vbLf, output)
+        Assert.Contains("noise words of documents: the and of to" & vbLf, output)
+        Assert.Contains("noise words of documents opened again: the and of to a an" & vbLf, output)
+        Assert.Contains("rules: Contract end date True" & vbLf, output)
+        Assert.Contains("rules after save: Contract expiry date False" & vbLf, output)
+        Assert.Contains("diagnostics: Database 0 | Activation 0 | GartaNia ", output)
+        Assert.Contains(Records(data, "DtSearchNoiseList"), Function(r) CStr(r.Attribute("tableId")) = "51" AndAlso CStr(r.Attribute("noiseList")) = "the and of to a an")
+        Assert.Contains(Records(data, "PropertyChangeRule"), Function(r) CStr(r.Attribute("name")) = "Contract expiry date" AndAlso CStr(r.Attribute("propertyChangeRuleId")) = "1")
     End Sub
 End Class
 
@@ -629,5 +661,54 @@ Public Module TemplatesTry
         added.Save()
         OnUi(form, Sub() form.TemplateTree.LoadChildNodes(root))
         Console.WriteLine("children of {0}: {1}", root.Text, OnUi(form, Function() String.Join(" | ", root.Nodes.Cast(Of DevComponents.AdvTree.Node)().Select(Function(n) n.Text))))
+    End Sub
+End Module
+
+''' <summary>
+''' The administration panel's active users (demo alone), noise list editor (the documents'
+''' noise words changed, saved and the editor opened again), property change rules (a rule renamed and
+''' disabled) and diagnostics (its services, each rated by its events).
+''' </summary>
+Public Module AdministrationWindowsTry
+    Public Sub Run(explorer As Windows.Forms.Form)
+        ClickPanelButton(explorer, "ActiveUsersButtonItem")
+        Dim form = ExplorerTry.WaitForForm("ActiveUsersForm")
+        Console.WriteLine("active users: " & OnUi(form, Function() AllControls(form).OfType(Of Windows.Forms.Label)().First().Text))
+        PressButton(form, "@General_Close")
+
+        ClickPanelButton(explorer, "NoiseListButtonItem")
+        form = ExplorerTry.WaitForForm("DtSearchNoiseListEditor")
+        Dim words = CType(ExplorerTry.Member(form, "DocumentsTextBox"), Windows.Forms.Control)
+        Console.WriteLine("noise words of documents: " & OnUi(form, Function() words.Text))
+        UserInput.TypeInto(words, "the and of to a an")
+        UserInput.Press(CType(ExplorerTry.Member(form, "SaveToolStripButton"), DevComponents.DotNetBar.BaseItem))
+        AnswerMessage("Yes")
+        UserInput.Press(CType(ExplorerTry.Member(form, "CloseToolStripButton"), DevComponents.DotNetBar.BaseItem))
+        Settle(explorer)
+        ClickPanelButton(explorer, "NoiseListButtonItem")
+        form = ExplorerTry.WaitForForm("DtSearchNoiseListEditor")
+        words = CType(ExplorerTry.Member(form, "DocumentsTextBox"), Windows.Forms.Control)
+        Console.WriteLine("noise words of documents opened again: " & OnUi(form, Function() words.Text))
+        UserInput.Press(CType(ExplorerTry.Member(form, "CloseToolStripButton"), DevComponents.DotNetBar.BaseItem))
+        Settle(explorer)
+
+        ClickPanelButton(explorer, "PropertyRuleManagerButtonItem")
+        form = ExplorerTry.WaitForForm("PropertyChangeRuleForm")
+        Settle(form)
+        Console.WriteLine("rules: " & Rows(form, "Name", "Enabled"))
+        SetCell(form, 0, "Name", "Contract expiry date")
+        SetCell(form, 0, "Enabled", False)
+        ClickButton(form, "@General_Save")
+        Settle(form)
+        Console.WriteLine("rules after save: " & Rows(form, "Name", "Enabled"))
+        PressButton(form, "@General_Close")
+
+        ClickPanelButton(explorer, "DiagnosticsButtonItem")
+        form = ExplorerTry.WaitForForm("Diagnostics")
+        Settle(form)
+        UserInput.Press(CType(ExplorerTry.Member(form, "ServicesTabItem"), DevComponents.DotNetBar.TabItem))
+        Settle(form)
+        Dim services = CType(ExplorerTry.Member(form, "ServicesListView"), Windows.Forms.ListView)
+        Console.WriteLine("diagnostics: " & OnUi(form, Function() String.Join(" | ", services.Items.Cast(Of Windows.Forms.ListViewItem)().Select(Function(i) i.Text & " " & i.ImageIndex))))
     End Sub
 End Module

@@ -144,17 +144,20 @@ Public Module ExplorerTry
 
     ''' <summary>
     ''' Answers the login form as a person does (account and password typed, OK clicked: demo/demo, or the
-    ''' account after an @ in the job, its password the same), then reads the main window; prints a line for each finding.
+    ''' account after an @ in the job, its password the same; this process's Windows account signs on without the form),
+    ''' then reads the main window; prints a line for each finding.
     ''' </summary>
     Private Sub Drive(job As String)
         Try
             Dim account = If(job.Contains("@"), job.Substring(job.IndexOf("@"c) + 1), "demo")
             job = job.Split("@"c)(0)
-            Dim login = WaitForForm("LoginForm")
-            Threading.Thread.Sleep(1000)
-            UserInput.TypeInto(CType(login.GetType().GetField("_AccountTextBox", Flags).GetValue(login), TextBox), account)
-            UserInput.TypeInto(CType(login.GetType().GetField("_PasswordTextBox", Flags).GetValue(login), TextBox), account)
-            UserInput.Press(CType(login.Invoke(New Func(Of Object)(Function() login.AcceptButton)), Button))
+            If account <> Environment.UserName Then
+                Dim login = WaitForForm("LoginForm")
+                Threading.Thread.Sleep(1000)
+                UserInput.TypeInto(CType(login.GetType().GetField("_AccountTextBox", Flags).GetValue(login), TextBox), account)
+                UserInput.TypeInto(CType(login.GetType().GetField("_PasswordTextBox", Flags).GetValue(login), TextBox), account)
+                UserInput.Press(CType(login.Invoke(New Func(Of Object)(Function() login.AcceptButton)), Button))
+            End If
             Dim explorer = WaitForForm("GartaNiaExplorer")
             Threading.Thread.Sleep(5000)
             If job <> "explorer" Then

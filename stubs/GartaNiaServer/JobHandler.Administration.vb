@@ -5,9 +5,11 @@
 ' devices signed in, the action, search and permission logs, the log entries the client's forms
 ' write, the user's preferences the main window saves before it opens the settings, and the
 ' current user's e-mail addresses and picture (the backstage's forms), and the folders of the
-' templates window (their templates are documents under them in the tree). Each list
+' templates window (their templates are documents under them in the tree), the noise lists of the
+' search (one per table), the property change rules and the diagnostics. Each list
 ' is read from the records of the data file in the element form the client's model writes, and
 ' what the client saves is written back in that form (a record with id 0 gets the next free id).
+' The diagnostics are computed from the data as they are asked for.
 Partial Public Class JobHandler
 
     Private Const NODETYPE_TEMPLATE As String = "71"
@@ -123,6 +125,28 @@ Partial Public Class JobHandler
                 Dim preference As XElement = FirstObject(P_(p, "preference"))
                 preference.Name = "UserPreferences"
                 Return StoreRecord(preference, "id").ToString()
+            Case "LoadDtSearchNoiseListAll"
+                Return ListAnswer(_Data.Records("DtSearchNoiseList"))
+            Case "SaveDtSearchNoiseList"
+                ' A table has one list: the one saved takes the place of the table's list.
+                Dim noiseList As XElement = FirstObject(P_(p, "dtSearchNoiseList"))
+                Dim existing As XElement = _Data.FindRecord("DtSearchNoiseList", "tableId", CStr(noiseList.Attribute("tableId")))
+                If existing Is Nothing Then
+                    _Data.AddRecord(noiseList)
+                Else
+                    existing.ReplaceWith(noiseList)
+                    _Data.Save()
+                End If
+                Return CStr(noiseList.Attribute("tableId"))
+            Case "LoadAllPropertyChangeRule"
+                Return ListAnswer(_Data.Records("PropertyChangeRule"))
+            Case "Save_PropertyChangeRule"
+                Dim rule As XElement = FirstObject(P_(p, "propertyChangeRule"))
+                rule.SetAttributeValue("lastEdited", DateTime.UtcNow.ToString("u"))
+                rule.SetAttributeValue("lastEditedBy", CallerUserId(caller))
+                Return StoreRecord(rule, "propertyChangeRuleId").ToString()
+            Case "Load_Diagnostics_10076001"
+                Return ObjectAnswer(Diagnostics())
         End Select
         Return Nothing
     End Function
@@ -161,6 +185,51 @@ Partial Public Class JobHandler
             _Data.Save()
         End If
     End Sub
+
+    ' DiagnosticsSourceType and EventEntryType of the client's model.
+    Private Const SOURCE_DATABASE As Integer = 8
+    Private Const SOURCE_ACTIVATION As Integer = 9
+    Private Const SOURCE_GARTANIA As Integer = 10
+    Private Const SOURCE_DOCUMENTSTORE As Integer = 11
+    Private Const EVENT_INFORMATION As Integer = 0
+    Private Const EVENT_WARNING As Integer = 1
+    Private Const EVENT_ERROR As Integer = 2
+
+    ''' <summary>
+    ''' The diagnostics the window rates each service by, computed from the data: the data file and
+    ''' what it holds (database), whether a licence key is stored (activation), the server's version
+    ''' and the exceptions the clients logged (GartaNia), the document versions (document store); and
+    ''' this stand-in's own status.
+    ''' </summary>
+    Private Function Diagnostics() As XElement
+        Dim now As String = DateTime.UtcNow.ToString("u")
+        Dim events As New XElement("events")
+        Dim addEvent = Sub(source As Integer, type As Integer, name As String, message As String, created As String)
+                           events.Add(New XElement("EventEntry", New XAttribute("eventEntryId", events.Elements().Count() + 1), New XAttribute("eventSource", source),
+                                                   New XAttribute("eventType", type), New XAttribute("name", name), New XAttribute("message", message),
+                                                   New XAttribute("created", created), New XAttribute("lastFound", now)))
+                       End Sub
+        addEvent(SOURCE_DATABASE, EVENT_INFORMATION, "Data file", String.Format("{0}: {1} users, {2} tree nodes, {3} settings", _Data.FileName, _Data.FindUsers().Count(),
+                                                                                  _Data.Nodes.Count(), _Data.SettingValues.Count()), IO.File.GetLastWriteTimeUtc(_Data.FileName).ToString("u"))
+        Dim licenceKey As XElement = _Data.FindSetting(838)
+        If licenceKey Is Nothing OrElse String.IsNullOrEmpty(CStr(licenceKey.Attribute("value"))) Then
+            addEvent(SOURCE_ACTIVATION, EVENT_WARNING, "Licence key", "No licence key is stored (setting 838).", now)
+        Else
+            addEvent(SOURCE_ACTIVATION, EVENT_INFORMATION, "Licence key", "A licence key is stored (setting 838).", now)
+        End If
+        addEvent(SOURCE_GARTANIA, EVENT_INFORMATION, "Server version", "Version " & _Data.General("version"), now)
+        For Each logged As XElement In _Data.Records("LogException")
+            addEvent(SOURCE_GARTANIA, EVENT_ERROR, "Client exception", If(CStr(logged.Attribute("exceptionString")), String.Empty).Split(ControlChars.Lf)(0).Trim(),
+                     If(CStr(logged.Attribute("utcDateTime")), now))
+        Next
+        Dim versions As IEnumerable(Of XElement) = _Data.Records("DocumentVersion")
+        addEvent(SOURCE_DOCUMENTSTORE, EVENT_INFORMATION, "Document versions", String.Format("{0} versions of {1} documents", versions.Count(),
+                                                                                             versions.Select(Function(v) CStr(v.Attribute("documentId"))).Distinct().Count()), now)
+        Dim started As New XElement("ServiceStatus", New XAttribute("serviceStatusId", 1), New XAttribute("serviceStatus", 0), New XAttribute("source", SOURCE_GARTANIA),
+                                    New XAttribute("serverName", Environment.MachineName), New XAttribute("runningAsAccount", Environment.UserName),
+                                    New XAttribute("created", Process.GetCurrentProcess().StartTime.ToUniversalTime().ToString("u")))
+        Return New XElement("Diagnostics", New XAttribute("version", 1), events, New XElement("serviceStatuses", started))
+    End Function
 
     Private Function LinkedPictureOf(ByVal tableId As String, ByVal recordId As String) As XElement
         Return _Data.Records("LinkedPicture").FirstOrDefault(Function(r) CStr(r.Attribute("tableId")) = tableId AndAlso CStr(r.Attribute("recordId")) = recordId)

@@ -33,6 +33,19 @@ Partial Public Class JobHandler
     End Property
 
     ''' <summary>
+    ''' The folder the server offers the client update in: the clientLocation of the web server's
+    ''' configuration (a Configuration record of type WebServer, its settings in its xml), empty
+    ''' where the data holds none, so that the client looks for no update.
+    ''' </summary>
+    Public ReadOnly Property ClientLocation As String
+        Get
+            Dim configuration As XElement = _Data.Records("Configuration").FirstOrDefault(Function(c) CStr(c.Attribute("type")) = CInt(GartaNia.Fundamentals.Model.Configuration.ConfigurationEnum.WebServer).ToString())
+            If configuration Is Nothing OrElse String.IsNullOrEmpty(CStr(configuration.Attribute("xml"))) Then Return String.Empty
+            Return If(CStr(FirstObject(CStr(configuration.Attribute("xml"))).Attribute("clientLocation")), String.Empty)
+        End Get
+    End Property
+
+    ''' <summary>
     ''' "n;m;" with, in request, &lt;root&gt;&lt;JobName&gt;params-text&lt;/JobName&gt;...&lt;/root&gt;. The answer
     ''' is &lt;response&gt;&lt;JobName&gt;answer-text&lt;/JobName&gt;...&lt;/response&gt;.
     ''' </summary>
@@ -152,8 +165,8 @@ Partial Public Class JobHandler
             Case "Setting_Save"
                 Return _Data.SaveSetting(FirstObject(P_(p, "setting"))).ToString()
 
-            ' ---- licence seats: other sessions used within the last minutes ----
-            Case "GetCountOtherActiveUser"
+            ' ---- licence seats and the active users window: other sessions used within the last minutes ----
+            Case "GetCountOtherActiveUser", "Invariant_GetCountOtherActiveUsers"
                 Dim since As DateTime = DateTime.Now.AddMinutes(-ACTIVE_SESSION_MINUTES)
                 ' A user counts once, however many sessions it holds (each clone of a client's
                 ' provider opens a session of its own).
@@ -272,7 +285,8 @@ Partial Public Class JobHandler
                  "LoadAllReports", "SaveReport", "WebHook_Save", "APIApplication_Save", "LoadAllCaseArchiveMappings", "SaveCaseArchiveMapping",
                  "SearchCriteria_Save", "UserMobile_LoadAll", "UserMobile_Expire", "LoadLog", "SaveLog", "Log_Search_LoadLog", "PermissionLogLoadPermissionLog",
                  "Save_PreferencesPerUser", "EmailAddress_Model_SaveList", "LoadLinkedPictureByRecordId",
-                 "SaveLinkedPicture", "SaveThumbLinkedPicture", "DeleteLinkedPictureByRecordId", "TemplateFolder_Save", "TemplateFolder_LoadById"
+                 "SaveLinkedPicture", "SaveThumbLinkedPicture", "DeleteLinkedPictureByRecordId", "TemplateFolder_Save", "TemplateFolder_LoadById",
+                 "LoadDtSearchNoiseListAll", "SaveDtSearchNoiseList", "LoadAllPropertyChangeRule", "Save_PropertyChangeRule", "Load_Diagnostics_10076001"
                 Return RunAdministrationJob(name, p, caller)
 
             ' ---- the forms explorer: the form designer's forms (JobHandler.Forms.vb) ----

@@ -1,7 +1,8 @@
 ' Stands in for the GartaNia application server (the web server behind 009's
 ' GartaNiaServiceClient) and its SQL Server database, which cannot be had here. It listens on
 ' http://127.0.0.1:<port>/ and answers the five web methods the client posts JSON to:
-' IsAvailable, Execute, ExecuteBatch, ExecuteWithAuthentication, ExecuteBatchWithAuthentication.
+' IsAvailable, Execute, ExecuteBatch, ExecuteWithAuthentication, ExecuteBatchWithAuthentication;
+' and ClientLocation, where the client's update check looks for a newer client.
 ' Each job's answer is built by JobHandler from the request XML and from the data file
 ' (DataStore), which is written back when a job saves something.
 '
@@ -134,6 +135,12 @@ Module Program
                     answer = handler.Run(CInt(body("job")), request, caller)
                 End If
                 WriteJson(context.Response, 200, New JObject(New JProperty("d", answer)))
+
+            Case "ClientLocation"
+                ' The client's update check at each start: the folder it looks for a newer client in.
+                Dim location As String = handler.ClientLocation
+                Console.WriteLine("ClientLocation -> {0}", If(location = "", "(none)", location))
+                WriteJson(context.Response, 200, New JObject(New JProperty("d", location)))
 
             Case Else
                 Console.WriteLine("UNKNOWN METHOD {0}", method)

@@ -560,12 +560,15 @@ Namespace UserInterface.RuntimeMFRule
 End Namespace
 
 Namespace UserInterface.PropertyChangeRule
-    ''' <summary>The property change rules.</summary>
+    ''' <summary>The property change rules: their names and whether they are enabled.</summary>
     Public Class PropertyChangeRuleForm
         Inherits Forms.ModelListForm
 
         Public Sub New()
             MyBase.New("@General_PropertyChangeRules", Function(p) Fundamentals.Model.PropertyChangeRule.PropertyChangeRule.LoadAll(p))
+            ShowColumns(Of Fundamentals.Model.PropertyChangeRule.PropertyChangeRule)("Name", "Enabled")
+            AllowEditing(False, "Name", "Enabled")
+            RecordsOf(Of Fundamentals.Model.PropertyChangeRule.PropertyChangeRule)(Sub(r) r.Save(), mandatory:=Function(r) r.Name)
         End Sub
     End Class
 End Namespace
