@@ -1,6 +1,6 @@
 ' Stands in for the GartaNia application server (the web server behind 009's
 ' GartaNiaServiceClient) and its SQL Server database, which cannot be had here. It listens on
-' http://127.0.0.1:<port>/ and answers the five web methods the client posts JSON to:
+' http://127.0.0.1:<port>/ and answers the web methods the client posts JSON to:
 ' IsAvailable, Execute, ExecuteBatch, ExecuteWithAuthentication, ExecuteBatchWithAuthentication;
 ' and ClientLocation, where the client's update check looks for a newer client.
 ' Each job's answer is built by JobHandler from the request XML and from the data file
