@@ -10,6 +10,20 @@ Partial Public Class StudioTests
 
     ' ---- the Studio tab ----
 
+    ''' <summary>The record types clicked in the Studio tab's panel, File and then Document again: the grid lists each type's workflows.</summary>
+    <Fact>
+    Public Sub ChoosingAnotherRecordTypeListsItsWorkflowsInTheGrid()
+        InStudio(Sub(studio)
+                     Dim panel = studio.WorkflowAreaManager.GartaNiaObjectItemPanel
+                     Dim grid = Find(Of DataGridView)(studio, "CustomDataGridViewX")
+                     Dim rows = Function() grid.Rows.Cast(Of DataGridViewRow)().Select(Function(row) DirectCast(row.DataBoundItem, WorkflowSearchResultItem).WorkflowId).ToArray()
+                     Click(panel.FileButtonItem)
+                     Assert.Equal({3}, rows())
+                     Click(panel.DocumentButtonItem)
+                     Assert.Equal({1, 2}, rows())
+                 End Sub)
+    End Sub
+
     <Fact>
     Public Sub CopyEditPropertiesAndDeleteFromTheRibbon()
         InStudio(Sub(studio)

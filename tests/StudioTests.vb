@@ -168,6 +168,36 @@ Partial Public Class StudioTests
         Assert.Equal(2, Global.GartaNia.Fundamentals.Model.Workflow.Workflow.LoadById(_provider, 1, False).WorkflowVersions.Count)
     End Sub
 
+    ''' <summary>
+    ''' In the designer window of workflow 1 Edit property opens its property approverId in its dialog; a new name
+    ''' and type there, OK and Save store them with the new version.
+    ''' </summary>
+    <Fact>
+    Public Sub EditPropertyInTheDesignerChangesTheSelectedPropertyWhichSaveStoresWithTheVersion()
+        InStudio(Sub(studio)
+                     WhenShown("Form", Sub(box) UserInput.Press(Find(Of Button)(box, "save")))
+                     WhenShown("DesignWorkflowForm", Sub(form)
+                                                         WhenShown("AddPropertyForm", Sub(dialog)
+                                                                                          UserInput.TypeInto(Find(Of TextBox)(dialog, "PropertyNameTextBox"), "reviewerId")
+                                                                                          UserInput.Press(Find(Of ComboBox)(dialog, "PropertyTypeComboBox"))
+                                                                                          UserInput.Keys("Down", "Return")
+                                                                                          UserInput.Press(Find(Of Button)(dialog, "OkButton"))
+                                                                                      End Sub)
+                                                         UserInput.Press(FindItem(form, "EditPropertyButtonItem"))
+                                                         Settle()
+                                                         UserInput.Press(FindItem(form, "SaveButtonItem"))
+                                                         Settle()
+                                                         UserInput.Press(DirectCast(Member(form, "Office2007StartButton"), DevComponents.DotNetBar.BaseItem))
+                                                         Settle()
+                                                         UserInput.Press(DirectCast(Member(form, "ExitButtonItem"), DevComponents.DotNetBar.BaseItem))
+                                                         Settle()
+                                                     End Sub)
+                     OpenInDesigner(studio, 1)
+                 End Sub)
+        Dim saved = Assert.Single(WorkflowVersion.LoadLatestVersion(_provider, 1).WorkflowVersionProperties)
+        Assert.Equal({"reviewerId", "Relationship"}, {saved.Name, saved.DataType.ToString()})
+    End Sub
+
     ''' <summary>A double-click on the workflow's row of the main window's grid (the designer window opens after its warning).</summary>
     Private Shared Sub OpenInDesigner(studio As ManagementStudio, workflowId As Integer)
         Dim grid = Find(Of DataGridView)(studio, "CustomDataGridViewX")

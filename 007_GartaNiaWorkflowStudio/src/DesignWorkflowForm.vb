@@ -165,6 +165,9 @@ Public Class DesignWorkflowForm
         RibbonBarsRecalLayout()
         DisableMethods()
         If Not Me.Workflow Is Nothing Then ShowDesigner()
+        ' Mono drops the DataMember that InitializeComponent sets before the version's source has its type, so the
+        ' property source listed the version itself (Current a WorkflowVersion): named again, it lists its properties.
+        Me.WorkflowVersionPropertyBindingSource.DataMember = "WorkflowVersionProperties"
         CheckButtons()
         ' This is reset after ShowDesigner so that changes raised while the designer loads do not
         ' count. Through the property setter it also disables the Save button. The change handler

@@ -122,6 +122,8 @@ Public Class StudioAreaManager
         Next
 
         StudioDataGridViewX.BindingSource.DataSource = WorkflowToDisplay
+        ' The same list again: it raises no change events, so the grid takes its new rows from here.
+        StudioDataGridViewX.BindingSource.ResetBindings(False)
         ' After a table change nothing is selected, so SelectedWorkflow is Nothing until the
         ' user picks a row.
         StudioDataGridViewX.ClearSelection()

@@ -67,10 +67,10 @@ Public Class UserPreferences
         If response.ServerReturnedNull Then
             Return 0
         Else
-            ' Task preferences are saved a second time when the server replies with a different
+            ' Task and workflow studio preferences (their xml carries the Id, read back over the record's) are saved a second time when the server replies with a different
             ' Id, so the serialized preference it stores carries that Id. The second call's
             ' response is not read.
-            If preference.Type = GartaNia.Fundamentals.Model.Preferences.UserPreferencesEnum.TaskPreferences Then
+            If preference.Type = GartaNia.Fundamentals.Model.Preferences.UserPreferencesEnum.TaskPreferences OrElse preference.Type = GartaNia.Fundamentals.Model.Preferences.UserPreferencesEnum.WorkflowStudio Then
                 If preference.Id <> CType(response.ToString(), Integer) Then
                     preference.Id = CType(response.ToString(), Integer)
                     preference.PackXml()
