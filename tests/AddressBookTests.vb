@@ -55,6 +55,17 @@ Public Class AddressBookTests
         Assert.Equal({"1801", "0"}, {"parentId", "isPrimary"}.Select(Function(a) CStr(persons.Single(Function(c) CStr(c.Attribute("displayName")) = "Karen Dahl").Attribute(a))))
     End Sub
 
+    ''' <summary>Anne Berg (of Havn Shipping A/S, Customers) moved with the ribbon's move button to Lund Papir ApS of Suppliers.</summary>
+    <Fact>
+    Public Sub AddressBook_MovesAPersonToAnotherCompany()
+        Dim data = ServerStandIn.CopyData()
+        Dim output = Run("AddressBookMove", data)
+        Assert.Contains("companies offered: Nordic Property A/S, Lund Papir ApS" & vbLf, output)
+        Assert.Contains("contacts of Suppliers: Lund Papir ApS, Anne Berg" & vbLf, output)
+        Dim person = Records(data, "Person").Single(Function(c) CStr(c.Attribute("displayName")) = "Anne Berg")
+        Assert.Equal({"4", "2"}, {"parentId", "contactTypeId"}.Select(Function(a) CStr(person.Attribute(a))))
+    End Sub
+
     ''' <summary>A local group created (first under a name in use: the client's message), a user added to it and removed; a user's vCard.</summary>
     <Fact>
     Public Sub AddressBook_CreatesALocalGroupAndAddsAndRemovesAMember()
@@ -287,6 +298,28 @@ Public Module AddressBookContactsTry
         AddressBookTry.Click(explorer, "OpenVCardButtonItem")
         AnswerMessage()
         Console.WriteLine("vCard: " & String.Join(" ", File.ReadAllLines(Path.Combine(Path.GetTempPath(), "Havn Shipping A_S.vcf"))))
+    End Sub
+End Module
+
+''' <summary>Selects Anne Berg in Customers, moves her with the ribbon's move button to the company picked; clicks Suppliers beside Customers and prints its list.</summary>
+Public Module AddressBookMoveTry
+    Public Sub Run(explorer As Form)
+        AddressBookTry.Open(explorer)
+        Dim customers = AddressBookTry.SelectContactType(explorer, "Customers")
+        AddressBookTry.SelectRow(explorer, "Anne Berg")
+        AddressBookTry.Pick(explorer, AddressBookTry.OpenWindow(explorer, "ABMoveButtonItem", "ContactPickerDialog"), "Lund Papir ApS", "companies offered")
+        ' A user waits for the list to be shown again without her, then clicks Suppliers beside Customers.
+        WaitForRows(explorer, Function(names) Not names.Contains("Anne Berg"))
+        ClickNode(AddressBookTry.OnUi(explorer, Function() customers.Parent.Nodes.Cast(Of DevComponents.AdvTree.Node)().First(Function(n) n.Text = "Suppliers")))
+        WaitForRows(explorer, Function(names) names.Contains("Lund Papir ApS"))
+        AddressBookTry.PrintRows(explorer, "contacts of Suppliers")
+    End Sub
+
+    Private Sub WaitForRows(explorer As Form, shown As Func(Of List(Of String), Boolean))
+        For i = 1 To 40
+            If shown(AddressBookTry.Rows(explorer).Select(AddressOf AddressBookTry.RowName).ToList()) Then Exit For
+            Threading.Thread.Sleep(500)
+        Next
     End Sub
 End Module
 

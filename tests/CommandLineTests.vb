@@ -7,10 +7,10 @@ Public Class CommandLineTests
     <Fact>
     Public Sub DnoLink_LocatesItsDocumentInItsFileWithoutAnError()
         Dim dno = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".dno")
-        Gartania.EmailHelperFunctions.DnoLink.CreateDno(CInt(GartaNia.Fundamentals.Enums.TableId.Document), "2026-0001-0001",
-            GartaNia.Fundamentals.Enums.TypeDNOShortcutAction.Locate, 1000).Save(dno)
+        Gartania.EmailHelperFunctions.DnoLink.CreateDno(CInt(GartaNia.Fundamentals.Enums.TableId.Document), "",
+            GartaNia.Fundamentals.Enums.TypeDNOShortcutAction.Locate, 1002).Save(dno)
         Dim output = Start(ServerStandIn.CopyData(), "DnoStart", dno)
-        Assert.Contains("located: 2026-0001 Office lease / Lease agreement", output)
+        Assert.Contains("located: 2026-0002 Annual accounts / Balance sheet", output)
         Assert.Contains("messages: none", output)
     End Sub
 

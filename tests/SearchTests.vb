@@ -5,7 +5,7 @@ Imports System.Windows.Forms
 ' The client's search in its main window (GartaNiaExplorer behind the licence checks, ExplorerTry)
 ' against the application-server stand-in, which evaluates each search against its data: the quick
 ' search box, the quick search window (by number, by title) and the address book's search; the search
-' tab with its detailed result list and an invalid search text; a saved search of "list all my searches"
+' tab with its detailed result list and an invalid search text; each saved search of "list all my searches"
 ' double-clicked, run and its hits listed.
 Public Class SearchTests
 
@@ -29,8 +29,9 @@ Public Class SearchTests
         Dim server = ServerStandIn.Start(port, ServerStandIn.CopyData(), ServerStandIn.LogTo("SearchTests.server.log"))
         Try
             Dim output = ExplorerTry.RunInOwnProcess(port, "SavedSearch")
-            Assert.Contains("all my searches: Edited since November", output)
+            Assert.Contains("all my searches: Edited since November, Contracts this year" & vbLf, output)
             Assert.Contains("saved search 'Edited since November': Lease agreement, Balance sheet, Draft lease amendment (3 rows)", output)
+            Assert.Contains("saved search 'Contracts this year': Lease agreement, Floor plan, Draft lease amendment (3 rows)", output)
         Finally
             If Not server.HasExited Then server.Kill()
         End Try
@@ -180,7 +181,7 @@ Public Module SearchTabTry
     End Sub
 End Module
 
-''' <summary>Works the saved searches of the search tab with the mouse: lists them, double-clicks one and prints the hits its search lists.</summary>
+''' <summary>Works the saved searches of the search tab with the mouse: lists them, double-clicks each in turn and prints the hits its search lists.</summary>
 Public Module SavedSearchTry
 
     Public Sub Run(explorer As Form)
@@ -189,14 +190,21 @@ Public Module SavedSearchTry
         Dim grid = CType(Member(Member(explorer, "AllSearches"), "Grid"), DataGridView)
         Dim names = QuickSearchTry.WaitUntil(explorer, Function() If(grid.Rows.Count = 0, Nothing, String.Join(", ", grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)))))
         Console.WriteLine("all my searches: " & names)
-        ' The user picks the search, then double-clicks it.
-        Dim index = Array.IndexOf(names.Split({", "}, StringSplitOptions.None), "Edited since November")
-        ScreenSteps.ClickRow(grid, index)
-        ScreenSteps.ClickRow(grid, index, True)
-        Console.WriteLine("saved search 'Edited since November': " & QuickSearchTry.WaitUntil(explorer, Function()
-                                                                                                            Dim list As Object = Member(explorer, "_ListSearchResults")
-                                                                                                            If list Is Nothing OrElse Not CType(list, Control).Visible OrElse list.OUItemListBindingSource.Count = 0 Then Return Nothing
-                                                                                                            Return String.Join(", ", Enumerable.Range(0, CInt(list.OUItemListBindingSource.Count)).Select(Function(i) CStr(list.GetOuItemByRowIndex(i).ItemName))) & " (" & CStr(list.OUTreeExplorerDataGridView.Rows.Count) & " rows)"
-                                                                                                        End Function))
+        Dim hits As String = Nothing
+        For Each search In {"Edited since November", "Contracts this year"}
+            ' Back to the list after the first search's hits; the user picks the search, then double-clicks it.
+            If hits IsNot Nothing Then DocumentJobsTry.Click(explorer, "SearchListAllButtonItem")
+            Dim index = Array.IndexOf(names.Split({", "}, StringSplitOptions.None), search)
+            ScreenSteps.ClickRow(grid, index)
+            ScreenSteps.ClickRow(grid, index, True)
+            Dim before = hits
+            hits = QuickSearchTry.WaitUntil(explorer, Function()
+                                                          Dim list As Object = Member(explorer, "_ListSearchResults")
+                                                          If list Is Nothing OrElse Not CType(list, Control).Visible OrElse list.OUItemListBindingSource.Count = 0 Then Return Nothing
+                                                          Dim shown = String.Join(", ", Enumerable.Range(0, CInt(list.OUItemListBindingSource.Count)).Select(Function(i) CStr(list.GetOuItemByRowIndex(i).ItemName))) & " (" & CStr(list.OUTreeExplorerDataGridView.Rows.Count) & " rows)"
+                                                          Return If(shown = before, Nothing, shown)
+                                                      End Function)
+            Console.WriteLine("saved search '" & search & "': " & hits)
+        Next
     End Sub
 End Module

@@ -309,14 +309,12 @@ Public Module TabsTry
     End Sub
 
     ''' <summary>
-    ''' Gives the document Balance sheet in the data its record (as the client's model writes it) and
-    ''' content for its active version.
+    ''' Gives the document Balance sheet of the data (its record shipped) content for its active version.
     ''' </summary>
     Public Sub AddBalanceSheetContent(data As String, content As Byte(), ParamArray more As XElement())
         Dim document = XDocument.Load(data)
         Dim records = document.Root.Element("records")
-        records.Add(XElement.Parse("<Document id=""1002"" parentId=""101"" parentType=""3"" fileId=""101"" fileStatus=""0"" title=""Balance sheet"" phraseMergeType=""0"" DocumentTypeId=""1"" extension=""xlsx"" created=""2026-11-02 09:15:00Z"" lastEdited=""2026-11-02 09:15:00Z"" lastUsed=""2026-11-02 09:15:00Z"" type=""0"" number="""" published=""0001-01-01 00:00:00Z"" offlineState=""0"" deletedDate=""0001-01-01 00:00:00Z"" properties_LastEdited=""2026-11-02 09:15:00Z"" attachmentCount=""0"" linkType=""0"" disableMerge=""0"" documentUsageType=""0"" checkOutDate=""0001-01-01 00:00:00Z"" isUsedAsLetterMergeSource=""0"" isLetterMergeSourceShortcut=""0"" canViewDocument=""1"" enableArchiving=""0"" automaticDiscardingState=""0"" automaticDiscardedDate=""0001-01-01 00:00:00Z"" deliveryType=""0"" permissionRootRecordId=""0"" permissionRootTableId=""0"" permissionsDisconnected=""0"" identityType=""0"" sqlServerUtcDate=""2026-11-02 09:15:00Z"" visitStatus=""0"" documentDirection=""0"" publicAccess=""0"" publicAccessStatus=""0"" certifiedBySigning=""0""><referencedExcelDocuments /></Document>"),
-                    New XElement("DocumentContent", New XAttribute("path", "balance-sheet.xlsx"), New XAttribute("extension", "xlsx"), New XAttribute("content", Convert.ToBase64String(content))), more)
+        records.Add(New XElement("DocumentContent", New XAttribute("path", "balance-sheet.xlsx"), New XAttribute("extension", "xlsx"), New XAttribute("content", Convert.ToBase64String(content))), more)
         records.Elements("DocumentVersion").Single(Function(v) v.Attribute("id").Value = "5003").SetAttributeValue("contentPath", "balance-sheet.xlsx")
         document.Save(data)
     End Sub

@@ -1,6 +1,6 @@
 ' Stands in for the address book jobs of the GartaNia application server: the contact types (lists) of
 ' the address book tree and their contacts (Company and Person records, kept in the element form the
-' client's Contact.ToXml writes), a contact saved, deleted, disabled or enabled, a person attached to a
+' client's Contact.ToXml writes), a contact saved, deleted, disabled, enabled or moved to another list, a person attached to a
 ' company (and made its primary person) or detached from it; the user groups of the tree (Group records,
 ' members as GroupMember records, a group under another as a GroupRelation record) with their users; the letter mailing lists of the user and their
 ' entries. Each answers from the data file in the form 009's WebService provider parses.
@@ -105,6 +105,18 @@ Partial Public Class JobHandler
                     person.SetAttributeValue("isPrimary", "0")
                     _Data.Save()
                 End If
+                Return String.Empty
+            Case "Contact_Move"
+                ' The contact moved to another list; a company's persons with it when asked.
+                Dim contact As XElement = FindContact(P_(p, "contactId"))
+                If contact Is Nothing OrElse _Data.FindRecord("ContactType", "contactTypeId", P_(p, "contactTypeId")) Is Nothing Then Throw New ArgumentException("No such contact or list.")
+                contact.SetAttributeValue("contactTypeId", P_(p, "contactTypeId"))
+                If P_(p, "moveChildPersons") = "1" OrElse P_(p, "moveChildPersons").ToLowerInvariant() = "true" Then
+                    For Each person As XElement In Contacts(TABLEID_PERSON).Where(Function(c) CStr(c.Attribute("parentId")) = P_(p, "contactId"))
+                        person.SetAttributeValue("contactTypeId", P_(p, "contactTypeId"))
+                    Next
+                End If
+                _Data.Save()
                 Return String.Empty
             Case "EnablePrimaryContact", "DisablePrimaryContact"
                 Dim person As XElement = FindContact(P_(p, "personId"))

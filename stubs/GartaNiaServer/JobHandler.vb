@@ -246,7 +246,7 @@ Partial Public Class JobHandler
             Case "ExplorerView_LoadByType", "ExplorerViewUserRelation_GetRelationForUserAndNode", "ExplorerViewUserRelation_Save", "LoadAllContactType", "LoadAllInUseContactType", "Contact_LoadByContactTypeId", "Contact_LoadById", "Contact_LoadPersonsByCompanyId",
                  "Contact_LoadPrimaryPersonByCompanyId", "Contact_InUse", "Contact_Save", "Contact_Delete", "Contact_MultipleDelete", "DisableContact", "EnableContact",
                  "Address_Model_LoadByParent", "Phone_Model_LoadByParent", "EmailAddress_Model_LoadByParent",
-                 "AttachPersonToCompany", "DeleteCompanyPersonRelation", "EnablePrimaryContact", "DisablePrimaryContact",
+                 "AttachPersonToCompany", "DeleteCompanyPersonRelation", "EnablePrimaryContact", "DisablePrimaryContact", "Contact_Move",
                  "Group_Model_LoadById", "User_LoadUsersByGroupId", "User_LoadByGroupId", "Group_CheckName", "Group_Save", "Group_AddUser", "Group_RemoveUser", "Group_Delete",
                  "Group_Model_LoadAll", "Group_InUse", "Group_InsertRelation", "Group_DeleteRelation",
                  "LetterMailingList_LoadByUserId", "LetterMailingList_LoadById", "LetterMailingList_CheckName", "LetterMailingList_InUse", "LetterMailingList_Save", "LetterMailingList_Delete",

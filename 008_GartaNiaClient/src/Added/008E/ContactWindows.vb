@@ -191,7 +191,7 @@ Namespace ActionModel
         ''' <summary>
         ''' The address book jobs the main window starts on a contact (Id) or a contact list: create a
         ''' person or company in its window, edit one, attach a person to a company or detach it,
-        ''' make a person its company's primary person or not, disable, enable or delete a contact,
+        ''' move a contact to a company, make a person its company's primary person or not, disable, enable or delete a contact,
         ''' open its vCard. The explorer lists the contacts again after a job that changed them.
         ''' </summary>
         Protected Overrides Function ExecuteJob() As DialogResult
@@ -232,6 +232,20 @@ Namespace ActionModel
                     Using picker As New UserInterface.Contact.ContactPickerDialog(company.DisplayName, persons)
                         result = picker.ShowDialog(TryCast(Owner, Form))
                         If result = DialogResult.OK Then Fundamentals.Model.AddressBook.Contact.AttachPerson(provider, picker.SelectedContact.ContactId, company.ContactId, 0, False)
+                    End Using
+                Case Fundamentals.Enums.Job.Contact_Move
+                    ' A company (of any list, not the contact's own) chosen as the contact's new place: the
+                    ' contact moved to the company's list (a company with its persons), a person attached to it.
+                    Dim contact As Fundamentals.Model.AddressBook.Contact = Fundamentals.Model.AddressBook.Contact.LoadById(provider, Id)
+                    If contact Is Nothing Then Return DialogResult.Cancel
+                    Dim companies As List(Of Fundamentals.Model.AddressBook.Contact) = Fundamentals.Model.AddressBook.Contact.LoadByContactTypeId(provider, Fundamentals.Enums.TableId.Company, String.Empty).
+                        Where(Function(c) c.ContactId <> contact.ContactId AndAlso c.ContactId <> contact.ParentId).ToList()
+                    Using picker As New UserInterface.Contact.ContactPickerDialog(contact.DisplayName, companies)
+                        result = picker.ShowDialog(TryCast(Owner, Form))
+                        If result = DialogResult.OK Then
+                            Fundamentals.Model.AddressBook.Contact.Move(provider, contact.ContactId, picker.SelectedContact.ContactTypeId, True)
+                            If TypeOf contact Is Fundamentals.Model.AddressBook.Person Then Fundamentals.Model.AddressBook.Contact.AttachPerson(provider, contact.ContactId, picker.SelectedContact.ContactId, 0, False)
+                        End If
                     End Using
                 Case Fundamentals.Enums.Job.CreatedDetachCompanyFromPerson
                     Dim person As Fundamentals.Model.AddressBook.Contact = Fundamentals.Model.AddressBook.Contact.LoadById(provider, Id)
