@@ -308,9 +308,13 @@ Public Module AddressBookMoveTry
         Dim customers = AddressBookTry.SelectContactType(explorer, "Customers")
         AddressBookTry.SelectRow(explorer, "Anne Berg")
         AddressBookTry.Pick(explorer, AddressBookTry.OpenWindow(explorer, "ABMoveButtonItem", "ContactPickerDialog"), "Lund Papir ApS", "companies offered")
-        ' A user waits for the list to be shown again without her, then clicks Suppliers beside Customers.
+        ' A user waits for the list to be shown again without her, then clicks Suppliers beside Customers: a
+        ' second time where the first click only took the mouse back from the ribbon (Mono leaves it there
+        ' after its button's window closed).
         WaitForRows(explorer, Function(names) Not names.Contains("Anne Berg"))
-        ClickNode(AddressBookTry.OnUi(explorer, Function() customers.Parent.Nodes.Cast(Of DevComponents.AdvTree.Node)().First(Function(n) n.Text = "Suppliers")))
+        Dim suppliers = AddressBookTry.OnUi(explorer, Function() customers.Parent.Nodes.Cast(Of DevComponents.AdvTree.Node)().First(Function(n) n.Text = "Suppliers"))
+        ClickNode(suppliers)
+        If AddressBookTry.OnUi(explorer, Function() AddressBookTry.Tree(explorer).SelectedNode IsNot suppliers) Then ClickNode(suppliers)
         WaitForRows(explorer, Function(names) names.Contains("Lund Papir ApS"))
         AddressBookTry.PrintRows(explorer, "contacts of Suppliers")
     End Sub
