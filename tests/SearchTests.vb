@@ -45,6 +45,8 @@ Public Class SearchTests
         Try
             Dim output = ExplorerTry.RunInOwnProcess(port, "SearchTab")
             Assert.Contains("search tab '2025': 2026-0002 Annual accounts, Balance sheet 2025", output)
+            Assert.Contains("search tab columns: @General_Name 2026-0002 Annual accounts | @Search_Relevance 100 | @General_LastEdited 2026-11-02 09:15:00Z; " &
+                            "@General_Name Balance sheet 2025 | @Search_Relevance 100 | @General_LastEdited 2026-11-02 09:15:00Z", output)
             Assert.Contains("search tab '-lease': @General_ParameterFreeTextInvalid", output)
         Finally
             If Not server.HasExited Then server.Kill()
@@ -169,6 +171,10 @@ Public Module SearchTabTry
                                                                                        If results Is Nothing OrElse results.RowsCount = 0 Then Return Nothing
                                                                                        Return String.Join(", ", CType(results.Items, IEnumerable).Cast(Of Object)().Select(Function(r) CStr(r.DisplayName)))
                                                                                    End Function))
+        ' What the result list shows under its headers (the last edit as the data's UTC time).
+        Dim grid = CType(Member(Member(explorer, "SearchResults"), "MainGrid"), DataGridView)
+        Dim cell As Func(Of DataGridViewCell, String) = Function(c) If(TypeOf c.Value Is Date, CDate(c.Value).ToUniversalTime().ToString("u"), CStr(c.FormattedValue))
+        Console.WriteLine("search tab columns: " & QuickSearchTry.WaitUntil(explorer, Function() String.Join("; ", grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) String.Join(" | ", grid.Columns.Cast(Of DataGridViewColumn)().Select(Function(c) c.HeaderText & " " & cell(r.Cells(c.Index))))))))
         SearchFor(panel, "-lease")
         Console.WriteLine("search tab '-lease': " & SearchMessages.WaitFor("@General_ParameterFreeTextInvalid"))
     End Sub

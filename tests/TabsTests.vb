@@ -19,6 +19,8 @@ Public Class TabsTests
             Dim output = ExplorerTry.RunInOwnProcess(port, "Tasks")
             Assert.Contains("without a subject: @General_TaskSubjectMustBeFilledIn", output)
             Assert.Contains("tasks of demo: Check the figures (Balance sheet, assigned to 2)", output)
+            Assert.Contains("subject cell: Check the figures", output)
+            Assert.Contains("opened again: Check the figures / Compare with the audit", output)
             Assert.DoesNotContain("failed", output)
             Dim secondsTasks = TabsTry.SignIn(port, "second", "second").Notification.LoadAllByType(Notification.Notification.NotificationType.TaskNotification,
                 Notification.Notification.FilterType.AssignedToMe, 0, 0)
@@ -399,6 +401,7 @@ Public Module TasksTry
         ClickChildButton(field)
         Console.WriteLine("without a subject: " & FieldError(field, "_SubjectBox"))
         TypeIntoField(field, "_SubjectBox", "Check the figures")
+        TypeIntoField(field, "_TextBox", "Compare with the audit")
         ChooseInList(CType(Member(field, "_AssignedToBox"), ComboBox), "Second")
         ClickChildButton(field)
         Threading.Thread.Sleep(2000)
@@ -408,8 +411,15 @@ Public Module TasksTry
         Dim folder = Member(Member(explorer, "NotificationExplorer"), "NotificationFolderExplorer")
         Dim tasks = OnUi(explorer, Function() CType(Member(folder, "Items"), IEnumerable).Cast(Of Notification.TaskNotification)().ToList())
         Console.WriteLine("tasks of demo: " & String.Join(", ", tasks.Select(Function(t) $"{t.Subject} ({t.ReferenceTitle}, assigned to {t.AssignedToId})")))
-        ClickRow(CType(Member(folder, "MainGrid"), DataGridView), 0, twice:=True)
+        Dim grid = CType(Member(folder, "MainGrid"), DataGridView)
+        Console.WriteLine("subject cell: " & OnUi(grid, Function() CStr(grid.Rows(0).Cells("Subject").FormattedValue)))
+        ClickRow(grid, 0, twice:=True)
         field = WaitForObjectForm(host)
+        Dim shown = field
+        ' The description as seen: the box's text where nothing covers its first line.
+        Dim description = CType(Member(field, "_TextBox"), Control)
+        Console.WriteLine("opened again: " & OnUi(field, Function() CType(Member(shown, "_SubjectBox"), Control).Text & " / " &
+            If(shown.GetChildAtPoint(New Drawing.Point(description.Left + 5, description.Top + 5)) Is description, description.Text, "(covered)")))
         ChooseInList(CType(Member(field, "_StatusBox"), ComboBox), Notification.Notification.StatusType.Completed.ToString())
         ClickChildButton(field)
         Threading.Thread.Sleep(2000)

@@ -227,14 +227,14 @@ Partial Public Class JobHandler
 
     ''' <summary>
     ''' The document of a tree node in the element form Document.FromXml reads: its record where the
-    ''' data holds one, else made from the node and its versions.
+    ''' data holds one, else made from the node and its versions; what FromXml reads and the record
+    ''' lacks (offlineState, properties_LastEdited ...) is taken from the one made.
     ''' </summary>
     Private Function DocumentModel(ByVal node As XElement) As XElement
         Dim record As XElement = RecordOf(node)
-        If record IsNot Nothing Then Return record
         Dim created As String = If(DateOf(node, "created")?.ToString("u"), NO_DATE)
         Dim lastEdited As String = If(DateOf(node, "lastEdited")?.ToString("u"), NO_DATE)
-        Return New XElement("Document",
+        Dim made As New XElement("Document",
             New XAttribute("id", CStr(node.Attribute("id"))), New XAttribute("parentId", CStr(node.Attribute("parent"))), New XAttribute("parentType", CStr(node.Attribute("parentNodeType"))),
             New XAttribute("fileId", If(CStr(node.Attribute("FileID")), "0")), New XAttribute("title", CStr(node.Attribute("name"))), New XAttribute("name", CStr(node.Attribute("name"))),
             New XAttribute("extension", If(CStr(node.Attribute("extension")), "")), New XAttribute("DocumentTypeId", If(CStr(node.Attribute("documentTypeId")), "0")),
@@ -242,6 +242,10 @@ Partial Public Class JobHandler
             New XAttribute("created", created), New XAttribute("lastEdited", lastEdited), New XAttribute("lastUsed", lastEdited), New XAttribute("type", "0"), New XAttribute("number", ""),
             New XAttribute("published", If(CStr(node.Attribute("published")) = "1", lastEdited, NO_DATE)), New XAttribute("offlineState", If(CStr(node.Attribute("offlineState")), "0")),
             New XAttribute("deletedDate", NO_DATE), New XAttribute("properties_LastEdited", lastEdited))
+        If record Is Nothing Then Return made
+        Dim answer As New XElement(record)
+        answer.Add(made.Attributes().Where(Function(a) answer.Attribute(a.Name) Is Nothing).Select(Function(a) New XAttribute(a)).ToList())
+        Return answer
     End Function
 
 #Region " What a node is searched by "

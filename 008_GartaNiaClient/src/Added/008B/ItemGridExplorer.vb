@@ -49,6 +49,10 @@ Namespace UserInterface.BaseClasses
             Try
                 _Items.Clear()
                 If items IsNot Nothing Then _Items.AddRange(items)
+                ' Bound again before the reset: Mono maps each column to a property index of the first
+                ' item's type, and the items are often of a derived type (DocumentSearchResult, TaskNotification).
+                MainGrid.DataSource = Nothing
+                MainGrid.DataSource = ItemsBindingSource
                 ItemsBindingSource.ResetBindings(False)
             Finally
                 CanGenerateEvent = wasGenerating

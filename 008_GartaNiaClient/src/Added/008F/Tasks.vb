@@ -106,6 +106,8 @@ Namespace UserInterface.Task
             Controls.Add(_SubjectBox)
             AddLabel("@General_Subject")
             Controls.Add(saveButton)
+            ' Docked last, so the base's title panel (docked at the top) does not cover the text's first lines.
+            _TextBox.BringToFront()
 
             ' No one (an empty entry) or one of the users.
             _AssignedToBox.Items.Add(String.Empty)
