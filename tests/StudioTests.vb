@@ -198,6 +198,47 @@ Partial Public Class StudioTests
         Assert.Equal({"reviewerId", "Relationship"}, {saved.Name, saved.DataType.ToString()})
     End Sub
 
+    ''' <summary>
+    ''' In the designer window of workflow 1 Add property lists the new property by its name, selected; Delete property
+    ''' on approverId's row selects the property that takes its place, and Save stores the one left with the new version.
+    ''' </summary>
+    <Fact>
+    Public Sub AddPropertyInTheDesignerListsAndSelectsTheNewPropertyAndDeleteSelectsTheNext()
+        Dim selected As New List(Of String)
+        InStudio(Sub(studio)
+                     WhenShown("Form", Sub(box) UserInput.Press(Find(Of Button)(box, "save")))
+                     WhenShown("DesignWorkflowForm", Sub(form)
+                                                         Dim grid = Find(Of DataGridView)(form, "PropertyDataGridView")
+                                                         Dim selectedName = Function() String.Join(",", grid.SelectedRows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells("DataGridViewTextBoxColumn1").FormattedValue)))
+                                                         WhenShown("AddPropertyForm", Sub(dialog)
+                                                                                          UserInput.TypeInto(Find(Of TextBox)(dialog, "PropertyNameTextBox"), "contractOwner")
+                                                                                          UserInput.Press(Find(Of ComboBox)(dialog, "PropertyTypeComboBox"))
+                                                                                          UserInput.Keys("Down", "Return")
+                                                                                          UserInput.Press(Find(Of Button)(dialog, "OkButton"))
+                                                                                      End Sub)
+                                                         UserInput.Press(FindItem(form, "AddPropertyButtonItem"))
+                                                         Settle()
+                                                         selected.Add(selectedName())
+                                                         Dim cell = grid.GetCellDisplayRectangle(grid.Columns("DataGridViewTextBoxColumn1").Index, 0, True)
+                                                         UserInput.ClickAt(grid, New Drawing.Point(cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2))
+                                                         Settle()
+                                                         WhenShown("MessageBoxForm", Sub(box) ClickButton(box, "Yes"))
+                                                         UserInput.Press(FindItem(form, "DeletePropertyButtonItem"))
+                                                         Settle()
+                                                         selected.Add(selectedName())
+                                                         UserInput.Press(FindItem(form, "SaveButtonItem"))
+                                                         Settle()
+                                                         UserInput.Press(DirectCast(Member(form, "Office2007StartButton"), DevComponents.DotNetBar.BaseItem))
+                                                         Settle()
+                                                         UserInput.Press(DirectCast(Member(form, "ExitButtonItem"), DevComponents.DotNetBar.BaseItem))
+                                                         Settle()
+                                                     End Sub)
+                     OpenInDesigner(studio, 1)
+                 End Sub)
+        Assert.Equal({"contractOwner", "contractOwner"}, selected)
+        Assert.Equal("contractOwner", Assert.Single(WorkflowVersion.LoadLatestVersion(_provider, 1).WorkflowVersionProperties).Name)
+    End Sub
+
     ''' <summary>A double-click on the workflow's row of the main window's grid (the designer window opens after its warning).</summary>
     Private Shared Sub OpenInDesigner(studio As ManagementStudio, workflowId As Integer)
         Dim grid = Find(Of DataGridView)(studio, "CustomDataGridViewX")

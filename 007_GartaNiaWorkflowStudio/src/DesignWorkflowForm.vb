@@ -166,8 +166,11 @@ Public Class DesignWorkflowForm
         DisableMethods()
         If Not Me.Workflow Is Nothing Then ShowDesigner()
         ' Mono drops the DataMember that InitializeComponent sets before the version's source has its type, so the
-        ' property source listed the version itself (Current a WorkflowVersion): named again, it lists its properties.
+        ' property source listed the version itself (Current a WorkflowVersion): named again, it lists its properties,
+        ' and the grid, bound again, maps its columns to a property's (Mono maps them to the type first bound).
         Me.WorkflowVersionPropertyBindingSource.DataMember = "WorkflowVersionProperties"
+        Me.PropertyDataGridView.DataSource = Nothing
+        Me.PropertyDataGridView.DataSource = Me.WorkflowVersionPropertyBindingSource
         CheckButtons()
         ' This is reset after ShowDesigner so that changes raised while the designer loads do not
         ' count. Through the property setter it also disables the Save button. The change handler
@@ -536,6 +539,8 @@ Public Class DesignWorkflowForm
         Dim ap As New AddPropertyForm(WorkflowVersion, My.MyApplication.Provider)
         If ap.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
             WorkflowVersion.WorkflowVersionProperties.Add(ap.Property)
+            ' The list raises no change events: the source is reset so that the grid has the new row.
+            Me.WorkflowVersionPropertyBindingSource.ResetBindings(False)
             Designer.AddWFProperty(ap.Property)
             Me.CurrentProperty = ap.Property
             CheckButtons()
@@ -565,7 +570,8 @@ Public Class DesignWorkflowForm
             End If
             Designer.DeleteWFProperty(Me.CurrentProperty)
             WorkflowVersion.WorkflowVersionProperties.Remove(Me.CurrentProperty)
-            ' After the Remove, the binding source's Current is whichever item moved into the
+            Me.WorkflowVersionPropertyBindingSource.ResetBindings(False)
+            ' After the Remove and the reset, the binding source's Current is whichever item moved into the
             ' freed position, or Nothing when the list is empty. This assignment therefore
             ' re-selects that item in the grid and commits any pending edit; it is not a no-op.
             Me.CurrentProperty = Me.CurrentProperty
