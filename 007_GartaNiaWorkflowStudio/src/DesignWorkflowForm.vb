@@ -572,7 +572,7 @@ Public Class DesignWorkflowForm
             WorkflowVersion.WorkflowVersionProperties.Remove(Me.CurrentProperty)
             Me.WorkflowVersionPropertyBindingSource.ResetBindings(False)
             ' After the Remove and the reset, the binding source's Current is whichever item moved into the
-            ' freed position, or Nothing when the list is empty. This assignment therefore
+            ' freed position (the one before it where the last was removed), or Nothing when the list is empty. This assignment therefore
             ' re-selects that item in the grid and commits any pending edit; it is not a no-op.
             Me.CurrentProperty = Me.CurrentProperty
             CheckButtons()
