@@ -882,6 +882,8 @@ Namespace DevComponents.DotNetBar
 
         Public Sub New()
             AddHandler _combo.SelectedIndexChanged, Sub(s, e) RaiseEvent SelectedIndexChanged(Me, e)
+            ' The user's choice of an entry is also a click on the item (the callers' handlers of Click take it).
+            AddHandler _combo.SelectionChangeCommitted, Sub(s, e) RaiseClick()
         End Sub
 
         Public ReadOnly Property ComboBoxEx As Controls.ComboBoxEx

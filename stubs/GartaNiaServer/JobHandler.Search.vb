@@ -38,9 +38,10 @@ Partial Public Class JobHandler
                 Return ListAnswer({statistics}.Concat(hits.Take(limit).Select(Function(n) HierarchyItem(n)))) & RESULT_SEPARATOR & (hits.Count > limit).ToString()
             Case "Search_PerformSearch"
                 ' The detailed result list of the search tab: a page of SearchResult elements, ahead
-                ' of them one that carries the totals (found, pages, more results) and the times.
+                ' of them one that carries the totals (found, pages, more results) and the times;
+                ' the hits in the order of the search's sorting.
                 Dim search As XElement = FirstObject(P_(p, "search"))
-                Dim hits As List(Of XElement) = SearchNodes(search).Take(ResultLimit(search)).ToList()
+                Dim hits As List(Of XElement) = Sorted(SearchNodes(search), search).Take(ResultLimit(search)).ToList()
                 Dim perPage As Integer = Math.Max(1, CInt(If(CStr(search.Attribute("itemsPerPage")), "0")))
                 Dim page As Integer = Math.Max(1, CInt(If(CStr(search.Attribute("currentPage")), "1")))
                 Dim statistics As XElement = SearchResultElement(Nothing, hits.Count)
@@ -162,6 +163,34 @@ Partial Public Class JobHandler
                                      (startId <= 0 OrElse IsBelow(n, startId, startType)) AndAlso
                                      Matches(FreeTextOf(n), freeText) AndAlso Matches(TitleOf(n), title) AndAlso Matches(DescriptionOf(n), description) AndAlso
                                      filters.All(Function(f) Passes(n, f)))
+    End Function
+
+    ''' <summary>
+    ''' The hits in the order of the search's sorting (the number of its SearchSorting): by title, the
+    ''' name of the last editor, the last edit, the size, the creation or the number, ascending or
+    ''' descending; equal ones keep the data's order. The relevance is the same (100) for each hit
+    ''' here, so it, Custom and what the data holds nothing for (the document date ...) keep that order.
+    ''' </summary>
+    Private Function Sorted(ByVal hits As IEnumerable(Of XElement), ByVal search As XElement) As IEnumerable(Of XElement)
+        Dim sorting As Integer = CInt(If(CStr(search.Attribute("sorting")), "0"))
+        Dim key As Func(Of XElement, IComparable)
+        Select Case sorting
+            Case 1, 6 ' Title_Asc, Title_Desc: by the name the hit is listed under
+                key = Function(n) CStr(n.Attribute("name"))
+            Case 2, 7 ' LastEditedBy_Asc, LastEditedBy_Desc
+                key = Function(n) CStr(If(_Data.FindUser("userId", Value(RecordOf(n), "lastEditedBy", "0")), New XElement("User")).Attribute("userName"))
+            Case 8, 3 ' LastEdited_Asc, LastEdited_Desc
+                key = Function(n) If(DateOf(n, "lastEdited"), Date.MinValue)
+            Case 9, 4 ' Size_Asc, Size_Desc
+                key = Function(n) CLng(If(CStr(n.Attribute("fileSize")), "0"))
+            Case 10, 11, 22, 23 ' CreatedAscending, CreatedDescending, CreationDate_Ascending, CreationDate_Descending
+                key = Function(n) If(DateOf(n, "created"), Date.MinValue)
+            Case 16, 17 ' NumberAscending, NumberDescending
+                key = Function(n) NumberOf(n)
+            Case Else
+                Return hits
+        End Select
+        Return If({6, 7, 3, 4, 11, 23, 17}.Contains(sorting), hits.OrderByDescending(key), hits.OrderBy(key))
     End Function
 
     Private Shared Function Flag(ByVal element As XElement, ByVal name As String) As Boolean

@@ -193,7 +193,7 @@ Partial Public Class GartaNiaExplorer
         Else
 
             If DetailedSearchView Then
-                ' ComboItem6 is removed in detailed view, so sort index 9 (Relevance_Ascending)
+                ' ComboItem6 is removed in detailed view, so sort index 9 (Custom)
                 ' exists only in list view.
                 If SortComboBox.Items.Contains(ComboItem6) Then
                     SortComboBox.Items.Remove(ComboItem6)
@@ -271,25 +271,25 @@ Partial Public Class GartaNiaExplorer
         ' These indices must match the order of SortComboBox items and the mapping in
         ' SelectSortingBySelectedIndex.
         Select Case SearchPreferences.Sorting
-            Case SearchSorting.None
+            Case SearchSorting.Relevance_Descending
                 SortComboBox.SelectedIndex = 0
             Case SearchSorting.Text_Ascending
                 SortComboBox.SelectedIndex = 1
-            Case SearchSorting.Relevance_Descending
-                SortComboBox.SelectedIndex = 2
-            Case SearchSorting.CreationDate_Ascending
-                SortComboBox.SelectedIndex = 3
-            Case SearchSorting.CreationDate_Descending
-                SortComboBox.SelectedIndex = 4
-            Case SearchSorting.DocumentDate_Descending
-                SortComboBox.SelectedIndex = 5
-            Case SearchSorting.ModificationDate_Ascending
-                SortComboBox.SelectedIndex = 6
-            Case SearchSorting.ModificationDate_Descending
-                SortComboBox.SelectedIndex = 7
             Case SearchSorting.Text_Descending
+                SortComboBox.SelectedIndex = 2
+            Case SearchSorting.LastEditedBy_Asc
+                SortComboBox.SelectedIndex = 3
+            Case SearchSorting.LastEditedBy_Desc
+                SortComboBox.SelectedIndex = 4
+            Case SearchSorting.ModificationDate_Ascending
+                SortComboBox.SelectedIndex = 5
+            Case SearchSorting.ModificationDate_Descending
+                SortComboBox.SelectedIndex = 6
+            Case SearchSorting.Size_Asc
+                SortComboBox.SelectedIndex = 7
+            Case SearchSorting.Size_Desc
                 SortComboBox.SelectedIndex = 8
-            Case SearchSorting.Relevance_Ascending
+            Case SearchSorting.Custom
                 ' Index 9 is only valid while ComboItem6 is still in the list. Otherwise the
                 ' selection is left unchanged.
                 If SortComboBox.Items.Contains(ComboItem6) Then
@@ -340,25 +340,25 @@ Partial Public Class GartaNiaExplorer
 
         Select Case index
             Case 0
-                Return SearchSorting.None
+                Return SearchSorting.Relevance_Descending
             Case 1
                 Return SearchSorting.Text_Ascending
             Case 2
-                Return SearchSorting.Relevance_Descending
-            Case 3
-                Return SearchSorting.CreationDate_Ascending
-            Case 4
-                Return SearchSorting.CreationDate_Descending
-            Case 5
-                Return SearchSorting.DocumentDate_Descending
-            Case 6
-                Return SearchSorting.ModificationDate_Ascending
-            Case 7
-                Return SearchSorting.ModificationDate_Descending
-            Case 8
                 Return SearchSorting.Text_Descending
+            Case 3
+                Return SearchSorting.LastEditedBy_Asc
+            Case 4
+                Return SearchSorting.LastEditedBy_Desc
+            Case 5
+                Return SearchSorting.ModificationDate_Ascending
+            Case 6
+                Return SearchSorting.ModificationDate_Descending
+            Case 7
+                Return SearchSorting.Size_Asc
+            Case 8
+                Return SearchSorting.Size_Desc
             Case 9
-                Return SearchSorting.Relevance_Ascending
+                Return SearchSorting.Custom
         End Select
 
     End Function
