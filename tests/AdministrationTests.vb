@@ -179,6 +179,10 @@ Public Class AdministrationTests
         Assert.Contains("rules: Contract end date True" & vbLf, output)
         Assert.Contains("rules after save: Contract expiry date False" & vbLf, output)
         Assert.Contains("diagnostics: Database 0 | Activation 0 | GartaNia ", output)
+        Assert.Contains("events of Database: Information Data file" & vbLf, output)
+        Assert.Contains("events of Activation: Warning Licence key" & vbLf, output)
+        Assert.Contains("events of GartaNia: Information Server version", output)
+        Assert.Contains("events of DocumentStore: Information Document versions" & vbLf, output)
         Assert.Contains(Records(data, "DtSearchNoiseList"), Function(r) CStr(r.Attribute("tableId")) = "51" AndAlso CStr(r.Attribute("noiseList")) = "the and of to a an")
         Assert.Contains(Records(data, "PropertyChangeRule"), Function(r) CStr(r.Attribute("name")) = "Contract expiry date" AndAlso CStr(r.Attribute("propertyChangeRuleId")) = "1")
     End Sub
@@ -710,5 +714,12 @@ Public Module AdministrationWindowsTry
         Settle(form)
         Dim services = CType(ExplorerTry.Member(form, "ServicesListView"), Windows.Forms.ListView)
         Console.WriteLine("diagnostics: " & OnUi(form, Function() String.Join(" | ", services.Items.Cast(Of Windows.Forms.ListViewItem)().Select(Function(i) i.Text & " " & i.ImageIndex))))
+        ' Each service clicked in turn lists its events (type and name) below.
+        Dim events = CType(ExplorerTry.Member(form, "EventsListView"), Windows.Forms.ListView)
+        For index = 0 To OnUi(form, Function() services.Items.Count) - 1
+            UserInput.ClickAt(services, OnUi(form, Function() services.Items(index).Bounds.Location + New Drawing.Size(20, 5)))
+            Settle(form)
+            Console.WriteLine("events of " & OnUi(form, Function() services.Items(index).Text & ": " & String.Join(" | ", events.Items.Cast(Of Windows.Forms.ListViewItem)().Select(Function(i) i.Text & " " & i.SubItems(1).Text))))
+        Next
     End Sub
 End Module

@@ -205,9 +205,9 @@ Public Class Diagnostics
     End Function
 
     Private Function LoadEventEntries(ByVal serviceType As Fundamentals.Model.Diagnostics.Diagnostics.DiagnosticsSourceType) As ListView.ListViewItemCollection
-        ' This collection wraps EventsListView's own items, so each Add below puts the row
+        ' This is EventsListView's own item collection, so each Add below puts the row
         ' straight into the list. The return value is not needed for that.
-        Dim lvic As New ListView.ListViewItemCollection(EventsListView)
+        Dim lvic As ListView.ListViewItemCollection = EventsListView.Items
 
         If _Diagnostics IsNot Nothing Then
             For Each eventEntry As Fundamentals.Model.Diagnostics.EventEntry In _Diagnostics.Events
