@@ -118,6 +118,7 @@ Public Class AdministrationTests
         Dim data As XDocument = Nothing
         Dim output = RunJob("LogOut", data)
         Assert.Contains("others signed in before the log-out: 1" & vbLf, output)
+        Assert.Contains("active users with second: 2" & vbLf, output)
         Assert.Contains("others signed in after the log-out: 0" & vbLf, output)
     End Sub
 
@@ -555,12 +556,17 @@ End Module
 
 ''' <summary>
 ''' demo signs out with the user menu's switch-account item (confirmed); second, signed in meanwhile, asks
-''' the stand-in how many other users are signed in, before and after.
+''' the stand-in how many other users are signed in, before and after; demo's active users window, before, counts them both.
 ''' </summary>
 Public Module LogOutTry
     Public Sub Run(explorer As Windows.Forms.Form)
         Dim second = TabsTry.SignIn(0, "second", "second")
         Console.WriteLine("others signed in before the log-out: " & OthersSignedIn(second))
+        ClickPanelButton(explorer, "ActiveUsersButtonItem")
+        Dim form = ExplorerTry.WaitForForm("ActiveUsersForm")
+        Console.WriteLine("active users with second: " & OnUi(form, Function() AllControls(form).OfType(Of Windows.Forms.Label)().First().Text))
+        PressButton(form, "@General_Close")
+        UserInput.Press(CType(ExplorerTry.Member(explorer, "StartButton"), DevComponents.DotNetBar.BaseItem))
         UserInput.Press(CType(ExplorerTry.Member(explorer, "ButtonUserBasicSettings"), DevComponents.DotNetBar.BaseItem))
         Threading.Thread.Sleep(1000)
         UserInput.Press(CType(ExplorerTry.Member(explorer, "SwitchAccountLabelItem"), DevComponents.DotNetBar.BaseItem))

@@ -165,12 +165,12 @@ Partial Public Class JobHandler
             Case "Setting_Save"
                 Return _Data.SaveSetting(FirstObject(P_(p, "setting"))).ToString()
 
-            ' ---- licence seats and the active users window: other sessions used within the last minutes ----
+            ' ---- licence seats and the active users window: other users' sessions used within the last minutes ----
             Case "GetCountOtherActiveUser", "Invariant_GetCountOtherActiveUsers"
                 Dim since As DateTime = DateTime.Now.AddMinutes(-ACTIVE_SESSION_MINUTES)
                 ' A user counts once, however many sessions it holds (each clone of a client's
-                ' provider opens a session of its own).
-                Return _Sessions.Where(Function(s) s.Value >= since AndAlso Not String.Equals(s.Key, P_(p, "guid"), StringComparison.OrdinalIgnoreCase)).
+                ' provider opens a session of its own); the asking user's sessions count not at all.
+                Return _Sessions.Where(Function(s) s.Value >= since AndAlso Not String.Equals(s.Key, P_(p, "guid"), StringComparison.OrdinalIgnoreCase) AndAlso _SessionUsers(s.Key) <> caller.UserName.ToLowerInvariant()).
                     Select(Function(s) _SessionUsers(s.Key)).Distinct().Count().ToString()
 
             ' ---- the organisation tree, files and documents ----
