@@ -50,6 +50,9 @@ Public Class SearchTests
                             "@General_Name Balance sheet 2025 | @Search_Relevance 100 | @General_LastEdited 2026-11-02 09:15:00Z", output)
             Assert.Contains("search tab 'lease' by title: 2026-0001 Office lease, Draft lease amendment, Lease agreement" & vbLf, output)
             Assert.Contains("search tab 'lease' by title descending: Lease agreement, Draft lease amendment, 2026-0001 Office lease" & vbLf, output)
+            ' The sort box still shows the chosen entry once each search has reloaded the result boxes.
+            Assert.Contains("search tab sort box after the search: @Search_TitleAsc" & vbLf, output)
+            Assert.Contains("search tab sort box after the search: @Search_TitleDesc" & vbLf, output)
             Assert.Contains("search tab '-lease': @General_ParameterFreeTextInvalid", output)
         Finally
             If Not server.HasExited Then server.Kill()
@@ -189,8 +192,10 @@ Public Module SearchTabTry
         ChooseInOpenList(sortBox, "@Search_TitleAsc")
         shownNow = names(shownNow)
         Console.WriteLine("search tab 'lease' by title: " & shownNow)
+        Console.WriteLine("search tab sort box after the search: " & CStr(explorer.Invoke(New Func(Of String)(Function() sortBox.Text))))
         ChooseInOpenList(sortBox, "@Search_TitleDesc")
         Console.WriteLine("search tab 'lease' by title descending: " & names(shownNow))
+        Console.WriteLine("search tab sort box after the search: " & CStr(explorer.Invoke(New Func(Of String)(Function() sortBox.Text))))
         SearchFor(panel, "-lease")
         Console.WriteLine("search tab '-lease': " & SearchMessages.WaitFor("@General_ParameterFreeTextInvalid"))
     End Sub

@@ -293,7 +293,7 @@ Namespace ClientInterfaces
         Sub SelectOUItems(ByVal items As List(Of OU.OUItem), Optional scrollToSelectedObject As Boolean = False)
         ''' <summary>
         ''' The index is a position in the sort combo box, whose order Search_LoadComboBoxes
-        ''' follows: 0 for Relevance through 8 for NumberDescending, then 9 for Score.
+        ''' follows: 0 for Relevance; 1 to 8 for title, last edited by, last edited and size, each ascending then descending; 9 for Custom.
         ''' </summary>
         Function SelectSortingBySelectedIndex(index As Integer) As GartaNia.Fundamentals.Enums.SearchSorting
         Sub SetABRibbonIcons(ByVal contactType As GartaNia.Fundamentals.Model.Nodes.ContactTypeItemNode)

@@ -1380,26 +1380,26 @@ Namespace ClientServices
             ' The index order must match the order of the sort combo's items. A sorting not listed
             ' here leaves the current selection.
             Select Case searchPreferences.Sorting
-                Case Fundamentals.Enums.SearchSorting.Relevance
+                Case Fundamentals.Enums.SearchSorting.Relevance_Descending
                     My.Application.GartaNiaExplorer.SortComboBox.SelectedIndex = 0
-                Case Fundamentals.Enums.SearchSorting.CreatedAscending
+                Case Fundamentals.Enums.SearchSorting.Text_Ascending
                     My.Application.GartaNiaExplorer.SortComboBox.SelectedIndex = 1
-                Case Fundamentals.Enums.SearchSorting.CreatedDescending
+                Case Fundamentals.Enums.SearchSorting.Text_Descending
                     My.Application.GartaNiaExplorer.SortComboBox.SelectedIndex = 2
-                Case Fundamentals.Enums.SearchSorting.ModifiedAscending
+                Case Fundamentals.Enums.SearchSorting.LastEditedBy_Asc
                     My.Application.GartaNiaExplorer.SortComboBox.SelectedIndex = 3
-                Case Fundamentals.Enums.SearchSorting.ModifiedDescending
+                Case Fundamentals.Enums.SearchSorting.LastEditedBy_Desc
                     My.Application.GartaNiaExplorer.SortComboBox.SelectedIndex = 4
-                Case Fundamentals.Enums.SearchSorting.TitleAscending
+                Case Fundamentals.Enums.SearchSorting.ModificationDate_Ascending
                     My.Application.GartaNiaExplorer.SortComboBox.SelectedIndex = 5
-                Case Fundamentals.Enums.SearchSorting.TitleDescending
+                Case Fundamentals.Enums.SearchSorting.ModificationDate_Descending
                     My.Application.GartaNiaExplorer.SortComboBox.SelectedIndex = 6
-                Case Fundamentals.Enums.SearchSorting.NumberAscending
+                Case Fundamentals.Enums.SearchSorting.Size_Asc
                     My.Application.GartaNiaExplorer.SortComboBox.SelectedIndex = 7
-                Case Fundamentals.Enums.SearchSorting.NumberDescending
+                Case Fundamentals.Enums.SearchSorting.Size_Desc
                     My.Application.GartaNiaExplorer.SortComboBox.SelectedIndex = 8
-                Case Fundamentals.Enums.SearchSorting.Score
-                    ' Score maps to index 9 only while ComboItem6 is in the list; otherwise the
+                Case Fundamentals.Enums.SearchSorting.Custom
+                    ' Custom maps to index 9 only while ComboItem6 is in the list; otherwise the
                     ' selection is left as it was.
                     If My.Application.GartaNiaExplorer.SortComboBox.Items.Contains(My.Application.GartaNiaExplorer.ComboItem6) Then
                         My.Application.GartaNiaExplorer.SortComboBox.SelectedIndex = 9
