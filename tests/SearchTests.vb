@@ -5,7 +5,7 @@ Imports System.Windows.Forms
 ' The client's search in its main window (GartaNiaExplorer behind the licence checks, ExplorerTry)
 ' against the application-server stand-in, which evaluates each search against its data: the quick
 ' search box, the quick search window (by number, by title) and the address book's search; the search
-' tab with its detailed result list, ordered by its sort box, and an invalid search text; each saved search of "list all my searches"
+' tab with its detailed result list, paged by its page box and buttons, ordered by its sort box, and an invalid search text; each saved search of "list all my searches"
 ' double-clicked, run and its hits listed.
 Public Class SearchTests
 
@@ -48,6 +48,9 @@ Public Class SearchTests
             Assert.Contains("search tab '2025': 2026-0002 Annual accounts, Balance sheet 2025", output)
             Assert.Contains("search tab columns: @General_Name 2026-0002 Annual accounts | @Search_Relevance 100 | @General_LastEdited 2026-11-02 09:15:00Z; " &
                             "@General_Name Balance sheet 2025 | @Search_Relevance 100 | @General_LastEdited 2026-11-02 09:15:00Z", output)
+            Assert.Contains("search tab everything, 5 a page: 2026-0001 Office lease, 2026-0002 Annual accounts, Lease agreement, Floor plan, Balance sheet 2025 (2 pages)", output)
+            Assert.Contains("search tab page 2: Standard letter, Reminder, Draft lease amendment" & vbLf, output)
+            Assert.Contains("search tab Previous, Next: 2026-0001 Office lease, 2026-0002 Annual accounts, Lease agreement, Floor plan, Balance sheet 2025 / Standard letter, Reminder, Draft lease amendment" & vbLf, output)
             Assert.Contains("search tab 'lease' by title: 2026-0001 Office lease, Draft lease amendment, Lease agreement" & vbLf, output)
             Assert.Contains("search tab 'lease' by title descending: Lease agreement, Draft lease amendment, 2026-0001 Office lease" & vbLf, output)
             Assert.Contains("search tab '-lease': @General_ParameterFreeTextInvalid", output)
@@ -159,7 +162,7 @@ Public Module QuickSearchTry
 
 End Module
 
-''' <summary>Works the search tab with the mouse and keys: a free text, one sorted by the sort box, and an invalid one; prints what each found.</summary>
+''' <summary>Works the search tab with the mouse and keys: a free text, one paged, one sorted by the sort box, and an invalid one; prints what each found.</summary>
 Public Module SearchTabTry
 
     Public Sub Run(explorer As Form)
@@ -178,14 +181,28 @@ Public Module SearchTabTry
         Dim grid = CType(Member(Member(explorer, "SearchResults"), "MainGrid"), DataGridView)
         Dim cell As Func(Of DataGridViewCell, String) = Function(c) If(TypeOf c.Value Is Date, CDate(c.Value).ToUniversalTime().ToString("u"), CStr(c.FormattedValue))
         Console.WriteLine("search tab columns: " & QuickSearchTry.WaitUntil(explorer, Function() String.Join("; ", grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) String.Join(" | ", grid.Columns.Cast(Of DataGridViewColumn)().Select(Function(c) c.HeaderText & " " & cell(r.Cells(c.Index))))))))
-        ' The sort box runs the search again: the names in the list once they change.
+        ' The sort box, the page box and buttons run the search again: the names in the list once they change.
         Dim names As Func(Of String, String) = Function(before) QuickSearchTry.WaitUntil(explorer, Function()
                                                                                                 Dim shown = String.Join(", ", CType(Member(Member(explorer, "SearchResults"), "MainGrid"), DataGridView).Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).FormattedValue)))
                                                                                                 Return If(shown = before OrElse shown = "", Nothing, shown)
                                                                                             End Function)
+        ' 5 a page and a search for everything: the page box lists the pages; its page 2, then Previous and Next.
+        ChooseInOpenList(CType(Member(explorer, "ItemsComboBox"), DevComponents.DotNetBar.ComboBoxItem).ComboBoxEx, "5")
+        SearchFor(panel, "")
+        Dim shownNow = names("2026-0002 Annual accounts, Balance sheet 2025")
+        Dim pageBox = CType(Member(explorer, "PageComboBox"), DevComponents.DotNetBar.ComboBoxItem).ComboBoxEx
+        Console.WriteLine("search tab everything, 5 a page: " & shownNow & " (" & CStr(explorer.Invoke(New Func(Of String)(Function() pageBox.Items.Count.ToString()))) & " pages)")
+        ChooseInOpenList(pageBox, Nothing, 1)
+        shownNow = names(shownNow)
+        Console.WriteLine("search tab page 2: " & shownNow)
+        DocumentJobsTry.Click(explorer, "PreviousPageButton")
+        Dim previousPage = names(shownNow)
+        DocumentJobsTry.Click(explorer, "NextPageButton")
+        shownNow = names(previousPage)
+        Console.WriteLine("search tab Previous, Next: " & previousPage & " / " & shownNow)
         Dim sortBox = CType(Member(explorer, "SortComboBox"), DevComponents.DotNetBar.ComboBoxItem).ComboBoxEx
         SearchFor(panel, "lease")
-        Dim shownNow = names("2026-0002 Annual accounts, Balance sheet 2025")
+        shownNow = names(shownNow)
         ChooseInOpenList(sortBox, "@Search_TitleAsc")
         shownNow = names(shownNow)
         Console.WriteLine("search tab 'lease' by title: " & shownNow)
@@ -195,13 +212,13 @@ Public Module SearchTabTry
         Console.WriteLine("search tab '-lease': " & SearchMessages.WaitFor("@General_ParameterFreeTextInvalid"))
     End Sub
 
-    ''' <summary>Opens the drop-down list of box and clicks its entry of that text, where Mono's open list shows it (keys choose no entry there).</summary>
-    Private Sub ChooseInOpenList(box As ComboBox, text As String)
+    ''' <summary>Opens the drop-down list of box and clicks its entry of that text (or at index), where Mono's open list shows it (keys choose no entry there).</summary>
+    Private Sub ChooseInOpenList(box As ComboBox, text As String, Optional index As Integer = -1)
         UserInput.Press(box)
         Threading.Thread.Sleep(500)
         Dim list = CType(GetType(ComboBox).GetField("listbox_ctrl", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box), Control)
         Dim entry = CType(box.Invoke(New Func(Of Object)(Function() list.GetType().GetMethod("GetItemDisplayRectangle", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(list,
-                                                             {box.FindStringExact(text), list.GetType().GetProperty("UIATopItem", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(list)}))), Drawing.Rectangle)
+                                                             {If(index < 0, box.FindStringExact(text), index), list.GetType().GetProperty("UIATopItem", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(list)}))), Drawing.Rectangle)
         UserInput.ClickAt(list, New Drawing.Point(entry.X + entry.Width \ 2, entry.Y + entry.Height \ 2))
     End Sub
 

@@ -75,12 +75,16 @@ Namespace UserInterface.Search
             If statistics IsNot Nothing Then
                 _TotalFound = statistics.TotalFound
                 _Search.MoreResultsPresent = statistics.MoreResultsPresent
+                _Search.PageCount = statistics.PageCount
                 SearchEngineTime = statistics.SearchEngineTime
                 SQLServerTime = statistics.SQLServerTime
                 WebServerNetworkTime = statistics.WebServerNetworkTime
             Else
                 _TotalFound = RowsCount
             End If
+            ' The page, items and sort boxes follow the search; the page buttons the page now selected.
+            My.MyApplication.ExplorerManager.Search_LoadComboBoxes(SearchPreferences, _Search)
+            My.Application.GartaNiaExplorer.CheckSearchButtons()
             Return _TotalFound
         End Function
 

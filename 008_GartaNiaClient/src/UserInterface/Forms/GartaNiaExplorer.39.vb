@@ -199,7 +199,6 @@ Partial Public Class GartaNiaExplorer
         If PageComboBox.SelectedIndex = 0 Then
             FirstPageButton.Enabled = False
             PreviousPageButton.Enabled = False
-            Return
         End If
         If PageComboBox.SelectedIndex = PageComboBox.Items.Count - 1 Then
             LastPageButton.Enabled = False
