@@ -242,13 +242,13 @@ Namespace UserInterface.Forms
 
 #Region "Document Area"
         ''' <summary>
-        ''' A search fills cell (0,0), spanning 2 columns and 4 rows, so it also covers row 3 where
-        ''' explorers sit.
+        ''' A search sits where explorers sit, in cell (0,3) spanning 2 columns; while it shows, the
+        ''' rows above take no height (RemovePathSelectorAndViewBar), so it fills the area. Hidden, it
+        ''' spans no cell of another control (Mono's TableLayoutPanel lays out hidden controls too).
         ''' </summary>
         Private Sub AddSearchToDocumentArea(ByVal control As Control)
-            DocumentAreaTableLayoutPanel.Controls.Add(control, 0, 0)
+            DocumentAreaTableLayoutPanel.Controls.Add(control, 0, 3)
             DocumentAreaTableLayoutPanel.SetColumnSpan(control, 2)
-            DocumentAreaTableLayoutPanel.SetRowSpan(control, 4)
         End Sub
         ''' <summary>
         ''' The name match ignores case and the first match in Controls order is returned. Nothing
@@ -266,8 +266,9 @@ Namespace UserInterface.Forms
             Return resultControl
         End Function
         ''' <summary>
-        ''' Explorers are placed in row 3 by AddExplorerToDocumentArea, so only visible controls in
-        ''' that row count. The first one in Controls order wins.
+        ''' Explorers and searches are placed in row 3 (AddExplorerToDocumentArea,
+        ''' AddSearchToDocumentArea), so only visible controls in that row count. The first one in
+        ''' Controls order wins.
         ''' </summary>
         Private Function GetExplorerFromDocumentArea() As Control
             ' Return Control visible and having TableLayout.GetRow(c)=3
@@ -333,7 +334,9 @@ Namespace UserInterface.Forms
         ''' <summary>
         ''' Layout is suspended so the removals cause a single layout pass on resume. Controls are
         ''' removed only if present, so calling this twice is harmless. Removed controls are not
-        ''' disposed here. BackForwardNavigationControl stays in the panel.
+        ''' disposed here. BackForwardNavigationControl stays in the panel, in its container in cell
+        ''' (0,0) (hidden outside the organisation tabs), so under Mono hidden explorers and searches
+        ''' do not move into that cell and push the top panel beside it out, as before any search.
         ''' </summary>
         Public Sub RemovePathSelectorAndViewBar()
             Try
@@ -346,9 +349,6 @@ Namespace UserInterface.Forms
                 End If
                 If DocumentAreaTableLayoutPanel.Controls.Contains(ParentFileControl) Then
                     DocumentAreaTableLayoutPanel.Controls.Remove(ParentFileControl)
-                End If
-                If DocumentAreaTableLayoutPanel.Controls.Contains(LayoutControlForViewBarAndCrumbBar) Then
-                    DocumentAreaTableLayoutPanel.Controls.Remove(LayoutControlForViewBarAndCrumbBar)
                 End If
 
 
