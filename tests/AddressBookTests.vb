@@ -9,6 +9,7 @@ Public Class AddressBookTests
     Public Sub AddressBook_ListsThePersonsCompaniesAndUsersWithTheirViews()
         Dim data = ServerStandIn.CopyData()
         Dim output = Run("AddressBookList", data)
+        Assert.Contains("address book opened after a search fills the document area: True", output)
         Assert.Contains("contact types: Customers, Suppliers", output)
         Assert.Contains("contacts of Customers: Nordic Property A/S, Havn Shipping A/S, Karen Dahl, Anne Berg, Bo Holm", output)
         Assert.Contains("company view: Nordic Property A/S, Havn Shipping A/S" & vbLf, output)
@@ -210,10 +211,20 @@ Public Class AddressBookTests
     End Function
 End Class
 
-''' <summary>Opens the address book tab and prints its contact lists, the contacts of a list in both views, and the users and groups.</summary>
+''' <summary>After a free-text search on the search tab, opens the address book tab (does its list fill the document area?) and prints its contact lists, the contacts of a list in both views, and the users and groups.</summary>
 Public Module AddressBookListTry
     Public Sub Run(explorer As Form)
+        DocumentJobsTry.Click(explorer, "SearchButtonItem")
+        UserInput.TypeInto(CType(AddressBookTry.Member(AddressBookTry.Member(explorer, "SearchFilterFlowControl"), "_SearchTextBox"), Control), "lease")
+        UserInput.Keys("Return")
+        QuickSearchTry.WaitUntil(explorer, Function()
+                                               Dim results As Object = AddressBookTry.Member(explorer, "SearchResults")
+                                               Return If(results Is Nothing OrElse results.RowsCount = 0, Nothing, "found")
+                                           End Function)
         AddressBookTry.Open(explorer)
+        ' The list and the rows above it (the top panel's) take the area's whole height.
+        Dim area = CType(AddressBookTry.Member(explorer, "DocumentAreaTableLayoutPanel"), TableLayoutPanel)
+        Console.WriteLine("address book opened after a search fills the document area: " & AddressBookTry.OnUi(explorer, Function() AddressBookTry.Grid(explorer).Height + area.GetRowHeights().Take(3).Sum() >= area.ClientSize.Height - 10))
         AddressBookTry.SelectContactType(explorer, "Customers")
         AddressBookTry.PrintRows(explorer, "contacts of Customers")
         ' The column views of the list (the view button's menu); the one chosen is the user's view of the list.
