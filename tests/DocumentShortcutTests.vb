@@ -78,6 +78,7 @@ Public Class DocumentShortcutTests
         Dim output = _Run.Output("AddFavourites")
         Assert.Contains("favourites: documents of Favourites: Watch list, Lease agreement, 2026-0002 Annual accounts", output)
         Assert.Contains("opened: Lease agreement.docx = Lease of the office premises", output)
+        Assert.Contains("start page: fills the document area", output)
         Assert.Equal({"1000", "101"}, _Run.Records("FavouriteContent").Where(Function(c) CStr(c.Attribute("userId")) = "1" AndAlso CStr(c.Attribute("favouriteFolderId")) = "-1").Select(Function(c) CStr(c.Attribute("recordId"))))
     End Sub
 
@@ -196,6 +197,10 @@ Public Module AddFavouritesTry
         DocumentJobsTry.SelectNode(explorer, "Example Ltd", "Finance", "2026-0002 Annual accounts")
         UserInput.Keys("shift+alt+f")
         Threading.Thread.Sleep(1000)
+        ' The root's start page, shown after a file's documents, fills the document area (not a short row below them).
+        DocumentJobsTry.SelectNode(explorer, "Example Ltd")
+        Dim fills = Function() OnUi(explorer, Function() CType(Member(explorer, "FavouriteTabsHolder"), Control).Height * 2 > CType(Member(explorer, "DocumentAreaTableLayoutPanel"), Control).Height)
+        Console.WriteLine("start page: " & DocumentJobsTry.WaitForText(Function() If(fills(), "fills the document area", "a short row"), "fills", 10))
         Console.WriteLine("favourites: " & FavouritesTry.Favourites(explorer, "Annual accounts"))
         DocumentJobsTry.SelectDocument(explorer, "Lease agreement", "Favourites")
         DocumentJobsTry.Click(explorer, "ShowVersionButtonItem")

@@ -70,7 +70,7 @@ Partial Public Class GartaNiaExplorer
             End If
             AddExplorerToDocumentArea(FavouriteTabsHolder)
             ' Hide 
-            HideExplorerInDocumentArea(StartUpPage)
+            HideExplorerInDocumentArea(FavouriteTabsHolder)
             ' unhide this explorer 
             FavouriteTabsHolder.Show()
             If FavouriteTabsHolder.MRUPosition > 0 Then
