@@ -45,6 +45,7 @@ Public Class SearchTests
         Dim server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("SearchTests.server.log"))
         Try
             Dim output = ExplorerTry.RunInOwnProcess(port, "SearchTab")
+            Assert.Contains("search tab from the organisation tab, height above it: 0" & vbLf, output)
             Assert.Contains("search tab '2025': 2026-0002 Annual accounts, Balance sheet 2025", output)
             Assert.Contains("search tab columns: @General_Name 2026-0002 Annual accounts | @Search_Relevance 100 | @General_LastEdited 2026-11-02 09:15:00Z; " &
                             "@General_Name Balance sheet 2025 | @Search_Relevance 100 | @General_LastEdited 2026-11-02 09:15:00Z", output)
@@ -173,6 +174,8 @@ Public Module SearchTabTry
         DocumentJobsTry.SelectNode(explorer, "Example Ltd")
         DocumentJobsTry.Click(explorer, "SearchButtonItem")
         Dim panel = CType(Member(explorer, "SearchFilterFlowControl"), Control)
+        ' Shown from the organisation tab, the search takes the document area's top: no strip of that tab's back/forward bar above it.
+        Console.WriteLine("search tab from the organisation tab, height above it: " & DocumentJobsTry.WaitForText(Function() CStr(explorer.Invoke(New Func(Of String)(Function() CType(Member(explorer, "DocumentAreaTableLayoutPanel"), TableLayoutPanel).GetRowHeights().Take(3).Sum().ToString()))), "0", 10))
         ' The detailed result list.
         SearchFor(panel, "2025")
         Console.WriteLine("search tab '2025': " & QuickSearchTry.WaitUntil(explorer, Function()

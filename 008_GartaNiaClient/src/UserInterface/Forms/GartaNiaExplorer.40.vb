@@ -219,6 +219,8 @@ Partial Public Class GartaNiaExplorer
         End If
 
         SearchTabItem.Checked = True
+        ' Shown above while an organisation tab was still selected; it stays in cell (0,0), hidden.
+        LayoutControlForViewBarAndCrumbBar.Hide()
         If SearchButtonItem.Checked Then
             Dim tempobject As Control = FindOnDocumentArea(Function(ctrl As Control) TypeOf ctrl Is SearchResults, "SearchResults")
             If tempobject IsNot Nothing AndAlso CType(tempobject, SearchResults).SelectedSearchItem IsNot Nothing Then
