@@ -532,8 +532,10 @@ Public Module MailListTry
         IO.File.WriteAllText(letter, "The delivery came two weeks late.")
         UserInput.Press(CType(Member(wizard, "_AddButton"), Button))
         DocumentJobsTry.PickFile(letter)
-        Threading.Thread.Sleep(1000)
-        UserInput.Press(CType(Member(wizard, "_ImportButton"), Button))
+        Dim import = CType(Member(wizard, "_ImportButton"), Button)
+        ' Import is enabled once the type, the location and a file are set.
+        DocumentJobsTry.WaitForText(Function() OnUi(wizard, Function() import.Enabled.ToString()), "True", 20)
+        UserInput.Press(import)
         DocumentJobsTry.WaitClosed(wizard)
         UserInput.Press(CType(Member(Member(explorer, "DocumentMailListSearchFilter1"), "_SearchButton"), Button))
         Threading.Thread.Sleep(2000)
