@@ -6,11 +6,12 @@ set -euo pipefail
 cd "$(dirname "$0")/.."
 dotnet build GartaNia.sln -nologo -v:q -clp:ErrorsOnly
 runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
-# Test classes by group, balanced by their measured times (about 18 minutes each here); the last group runs every
+# Test classes by group, balanced by their measured times (about 22 minutes each here); the last group runs every
 # class not named above it (today DocumentJobs, DocumentMove, DocumentShortcut, Forms and the short ones).
 # TabsTests and TabsMoreTests both publish to the stand-in's site folder (/tmp/gartania-published): one group.
 groups=(
-  "AdministrationTests CommandLineTests TaskListTests ExplorerTests OfflineSyncTests ClientJobsTests ImportTests"
+  "AdministrationTests CommandLineTests TaskListTests ExplorerTests OfflineSyncTests ClientJobsTests ImportTests
+   ClientCommonTests OfflineTests"
   "TabsTests TabsMoreTests SearchTests RibbonTests"
   "AddinTests AddressBookTests StudioTests"
   ""
