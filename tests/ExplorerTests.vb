@@ -127,11 +127,15 @@ Public Module ExplorerTry
 
     ''' <summary>The licence object (every module), made from the licence's XML form by the License class's own constructor.</summary>
     Friend Function MakeLicence() As GartaNia.Fundamentals.Model.License.License
+        Dim make = GetType(GartaNia.Fundamentals.Model.License.License).GetConstructors(BindingFlags.Instance Or BindingFlags.NonPublic).First(Function(c) c.GetParameters().Length = 3)
+        Return CType(make.Invoke(New Object() {LicenceXml(), Nothing, Nothing}), GartaNia.Fundamentals.Model.License.License)
+    End Function
+
+    ''' <summary>The licence's XML form: every module, five concurrent and five created users.</summary>
+    Friend Function LicenceXml() As String
         Dim modules = String.Concat([Enum].GetValues(GetType(GartaNia.Fundamentals.Model.License.LicenseType)).Cast(Of Integer)().Distinct().Where(Function(id) id > 0).
             Select(Function(id) $"<module id=""{id}"" count=""{If(id <= 2, 5, 0)}"" isCountModule=""{(id <= 2).ToString().ToLowerInvariant()}"" />"))
-        Dim xml = $"<installation><license name=""Test"" dataBase=""data.xml"" dataBaseServerName=""127.0.0.1"" licenseExpire=""2030-12-31""><modules>{modules}</modules></license></installation>"
-        Dim make = GetType(GartaNia.Fundamentals.Model.License.License).GetConstructors(BindingFlags.Instance Or BindingFlags.NonPublic).First(Function(c) c.GetParameters().Length = 3)
-        Return CType(make.Invoke(New Object() {xml, Nothing, Nothing}), GartaNia.Fundamentals.Model.License.License)
+        Return $"<installation><license name=""Test"" dataBase=""data.xml"" dataBaseServerName=""127.0.0.1"" licenseExpire=""2030-12-31""><modules>{modules}</modules></license></installation>"
     End Function
 
     Private Function LoadableTypes(assembly As Assembly) As IEnumerable(Of Type)

@@ -27,10 +27,14 @@ Friend NotInheritable Class ServerStandIn
 
     ''' <summary>
     ''' Starts the stand-in on port with data; each line it prints goes to output (when given). ioMap lets
-    ''' it read files by the Windows paths a client names (MONO_IOMAP=all).
+    ''' it read files by the Windows paths a client names (MONO_IOMAP=all). licenceXml, the licence's XML
+    ''' form (ExplorerTry.LicenceXml), is handed to it in a file of the test's own: it then serves what the
+    ''' licence's modules allow.
     ''' </summary>
-    Public Shared Function Start(port As Integer, data As String, Optional output As Action(Of String) = Nothing, Optional ioMap As Boolean = False) As Process
-        Dim server As New Process With {.StartInfo = New ProcessStartInfo("mono", $"""{Exe}"" {port} ""{data}""") With {
+    Public Shared Function Start(port As Integer, data As String, Optional output As Action(Of String) = Nothing, Optional ioMap As Boolean = False, Optional licenceXml As String = Nothing) As Process
+        Dim licence = If(licenceXml Is Nothing, "", $" ""{data}.licence""")
+        If licenceXml IsNot Nothing Then File.WriteAllText(data & ".licence", licenceXml)
+        Dim server As New Process With {.StartInfo = New ProcessStartInfo("mono", $"""{Exe}"" {port} ""{data}""{licence}") With {
             .UseShellExecute = False, .RedirectStandardInput = True, .RedirectStandardOutput = True}}
         If ioMap Then server.StartInfo.EnvironmentVariables("MONO_IOMAP") = "all"
         AddHandler server.OutputDataReceived, Sub(s, e) If output IsNot Nothing Then output(e.Data)

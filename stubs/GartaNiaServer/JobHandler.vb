@@ -14,14 +14,22 @@ Partial Public Class JobHandler
     Private Const NODETYPE_DOCUMENT As Integer = 5
 
     Private ReadOnly _Data As DataStore
+    ' The licence object a test's or a try's start handed on (Program.vb); Nothing on a plain start.
+    Private ReadOnly _Licence As GartaNia.Fundamentals.Model.License.License
     ' Sessions seen, by the InstanceGUID of the header: who used it and when.
     Private ReadOnly _Sessions As New Dictionary(Of String, DateTime)(StringComparer.OrdinalIgnoreCase)
     Private ReadOnly _SessionUsers As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
     Private ReadOnly _LoggedOutUsers As New HashSet(Of String)
 
-    Public Sub New(ByVal data As DataStore)
+    Public Sub New(ByVal data As DataStore, ByVal licence As GartaNia.Fundamentals.Model.License.License)
         _Data = data
+        _Licence = licence
     End Sub
+
+    ''' <summary>Whether the licence holds the module (its own HasModule); without a licence none.</summary>
+    Public Function HasModule(ByVal type As GartaNia.Fundamentals.Model.License.LicenseType) As Boolean
+        Return _Licence IsNot Nothing AndAlso _Licence.HasModule(type)
+    End Function
 
     ''' <summary>
     ''' AvailabilityResult.Available (0): the data file has been read.

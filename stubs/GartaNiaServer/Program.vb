@@ -6,11 +6,14 @@
 ' Each job's answer is built by JobHandler from the request XML and from the data file
 ' (DataStore), which is written back when a job saves something.
 '
-'   mono GartaNiaServer.exe [port] [data.xml]
+'   mono GartaNiaServer.exe [port] [data.xml] [licence.xml]
 '   mono GartaNiaServer.exe --set-password <account> <password> [data.xml]
 '
 ' The port defaults to the Port setting of GartaNiaServer.exe.config (8790), the data file to
 ' data.xml beside the program. Stop it with Enter or by ending its process.
+' licence.xml, which only a test's or a try's own start hands on, holds the licence's XML form: the
+' stand-in makes the licence object from it by the License class's own constructor and serves what
+' its modules allow (the daily mail); without it nothing licensed is served.
 Imports System.Configuration
 Imports System.IO
 Imports System.Net
@@ -32,12 +35,13 @@ Module Program
 
         Dim port As Integer = If(args.Length > 0, CInt(args(0)), CInt(If(ConfigurationManager.AppSettings("Port"), "8790")))
         Dim data As DataStore = DataStore.Load(DataFileName(If(args.Length > 1, args(1), Nothing)))
-        Dim handler As New JobHandler(data)
+        Dim licence As GartaNia.Fundamentals.Model.License.License = If(args.Length > 2, MakeLicence(File.ReadAllText(args(2))), Nothing)
+        Dim handler As New JobHandler(data, licence)
 
         Dim listener As New HttpListener()
         listener.Prefixes.Add(String.Format("http://127.0.0.1:{0}/", port))
         listener.Start()
-        Console.WriteLine("GartaNia server stand-in on http://127.0.0.1:{0}/ (data: {1})", port, data.FileName)
+        Console.WriteLine("GartaNia server stand-in on http://127.0.0.1:{0}/ (data: {1}; licence: {2})", port, data.FileName, If(licence Is Nothing, "none", args(2)))
 
         Dim worker As New Threading.Thread(Sub() Serve(listener, handler))
         worker.IsBackground = True
@@ -49,6 +53,15 @@ Module Program
         End If
         listener.Stop()
         Return 0
+    End Function
+
+    ''' <summary>
+    ''' The licence object of the licence's XML form, made by the License class's own (private)
+    ''' constructor, as the server's licence check makes it.
+    ''' </summary>
+    Private Function MakeLicence(ByVal xml As String) As GartaNia.Fundamentals.Model.License.License
+        Dim make As Reflection.ConstructorInfo = GetType(GartaNia.Fundamentals.Model.License.License).GetConstructors(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).First(Function(c) c.GetParameters().Length = 3)
+        Return CType(make.Invoke(New Object() {xml, Nothing, Nothing}), GartaNia.Fundamentals.Model.License.License)
     End Function
 
     ''' <summary>

@@ -144,7 +144,7 @@ Namespace Fundamentals.Enums
     HiddenAgendaArea = 128
     AllAssignedToMeVirtualNode = 129
     RecycleBin = 130
-    DailyMail = 131
+    DailyMail = DailyMailRoot
     AttachmentsExplorerFolderNode = 132
     EmailGroupNode = 133
     FavoritesPersonal = 134
@@ -194,7 +194,7 @@ Namespace Fundamentals.Enums
     LetterMailingListRootNode = 178
     MailListCategoryRootNolde = 179
     AllContactsInAddressBook = 180
-    DailyMailNode = 181
+    DailyMailNode = DailyMailRoot
     DnoObjectWithoutParentRootNode = 182
     WebClientManagementFolder = 183
     WebClientAgreementFolder = 184
