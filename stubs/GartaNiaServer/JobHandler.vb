@@ -189,9 +189,12 @@ Partial Public Class JobHandler
                 If journalLevel IsNot Nothing Then Return ListAnswer(journalLevel)
                 Dim taskListLevel As IEnumerable(Of XElement) = TaskListTreeLevel(p)
                 If taskListLevel IsNot Nothing Then Return ListAnswer(taskListLevel)
+                Dim dailyMailLevel As IEnumerable(Of XElement) = DailyMailTreeLevel(p)
+                If dailyMailLevel IsNot Nothing Then Return ListAnswer(dailyMailLevel)
                 ' A level of the templates (nodeType Template) holds the template documents too.
                 ' The favourites node holds the caller's favourite folders (JobHandler.Shortcuts.vb).
-                Return ListAnswer(WithFavouriteFolders(TreeLevel(CInt(P_(p, "parentId")), CInt(P_(p, "parentType")), P_(p, "showDocuments") = "1" OrElse P_(p, "nodeType") = NODETYPE_TEMPLATE), p, caller))
+                ' The top level holds the daily mail root as the licence allows (JobHandler.DailyMail.vb).
+                Return ListAnswer(WithDailyMailRoot(WithFavouriteFolders(TreeLevel(CInt(P_(p, "parentId")), CInt(P_(p, "parentType")), P_(p, "showDocuments") = "1" OrElse P_(p, "nodeType") = NODETYPE_TEMPLATE), p, caller)))
             Case "NodeBase_LoadByIdAndType"
                 Return ObjectAnswer(WithHasChildren(_Data.Nodes.FirstOrDefault(Function(n) CStr(n.Attribute("id")) = P_(p, "id") AndAlso CStr(n.Attribute("nodeType")) = P_(p, "nodeType")), True))
             Case "OrganizationalUnitLoadById"
@@ -360,6 +363,10 @@ Partial Public Class JobHandler
             ' ---- the unused database indexes the client reports to the licence service (JobHandler.LicenseService.vb) ----
             Case "Indexing_UnusedIndexes_RunAnalyzer"
                 Return RunUnusedIndexesJob(name)
+
+            ' ---- the daily mail's count (JobHandler.DailyMail.vb) ----
+            Case "GetDailyMailDocumentsCount"
+                Return DailyMailDocuments().Count().ToString()
 
             ' ---- the server's general data: its version, and the session's admin mode ----
             Case "Invariant_Check_ServerVersion"
