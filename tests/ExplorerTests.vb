@@ -42,7 +42,92 @@ Public Class ExplorerTests
         End Try
         Assert.Single(XDocument.Load(data).Root.Element("records").Elements("UserPreferences"), Function(p) CStr(p.Attribute("userId")) = "2")
     End Sub
+
+    ''' <summary>
+    ''' The daily mail, with the stand-in behind the licence (its DailyMail module): the root in the
+    ''' organisation tree with the count of its documents; clicked, the daily mail explorer lists them and
+    ''' shows the clicked one's details, and the ribbon offers properties and check out for it.
+    ''' </summary>
+    <Fact>
+    Public Sub DailyMail_ListsItsDocumentsWithTheirCountAndDetails()
+        Dim port = ServerStandIn.FreePort()
+        Dim server = ServerStandIn.Start(port, ServerStandIn.CopyData(), ServerStandIn.LogTo("ExplorerTests.dailymail.server.log"), licenceXml:=LicenceXml())
+        Try
+            Dim output = ExplorerTry.RunInOwnProcess(port, "DailyMail")
+            Assert.Contains("tree: Daily mail (2), Example Ltd, Recycle bin, Favourites", output)
+            Assert.Contains("daily mail list: Offer from Nordic Print, Parking permit application", output)
+            Assert.Contains("details: Offer from Nordic Print / Printing of the annual report, 500 copies", output)
+            Assert.Contains("ribbon for Offer from Nordic Print: properties True, check out True", output)
+        Finally
+            If Not server.HasExited Then server.Kill()
+        End Try
+    End Sub
 End Class
+
+''' <summary>
+''' The daily mail on the client's screen, run by ExplorerTests in the client's process: its steps one
+''' after another, done with the mouse as a user does, a line for each finding.
+''' </summary>
+Public Module DailyMailTry
+
+    Public Sub Run(explorer As Form)
+        Dim steps As New List(Of KeyValuePair(Of String, Action(Of Form))) From {
+            New KeyValuePair(Of String, Action(Of Form))("ShowDailyMail", AddressOf ShowDailyMail)}
+        For Each [step] In steps
+            Try
+                [step].Value.Invoke(explorer)
+            Catch ex As Exception
+                Console.WriteLine("{0} failed: {1}", [step].Key, ex)
+            End Try
+        Next
+    End Sub
+
+    ''' <summary>The tree's roots; the daily mail root clicked, its list; its first document clicked, its details and the ribbon's offer.</summary>
+    Private Sub ShowDailyMail(explorer As Form)
+        Console.WriteLine("tree: " & OnUi(explorer, Function() String.Join(", ", DocumentJobsTry.Tree(explorer).Nodes.Cast(Of DevComponents.AdvTree.Node)().Select(Function(n) n.Text))))
+        Dim list = OpenDailyMail(explorer)
+        Console.WriteLine("daily mail list: " & String.Join(", ", Items(list)))
+        ClickItem(list, "Offer from Nordic Print")
+        Dim details = CType(Member(list, "_DetailsPanel"), Control)
+        Console.WriteLine("details: " & DocumentJobsTry.WaitForText(Function() OnUi(details, Function() If(details.Visible, details.Text, "")), "Offer from Nordic Print").Replace(Environment.NewLine, " / "))
+        Dim properties = CType(Member(explorer, "PropertiesButtonItem"), DevComponents.DotNetBar.BaseItem)
+        Dim checkOut = CType(Member(explorer, "CheckOutButtonItem"), DevComponents.DotNetBar.BaseItem)
+        DocumentJobsTry.WaitUntil(Function() OnUi(explorer, Function() properties.Enabled AndAlso checkOut.Enabled), 10)
+        Console.WriteLine("ribbon for Offer from Nordic Print: properties {0}, check out {1}", OnUi(explorer, Function() properties.Visible AndAlso properties.Enabled), OnUi(explorer, Function() checkOut.Visible AndAlso checkOut.Enabled))
+    End Sub
+
+    ''' <summary>Clicks the daily mail root (its name starts with the daily mail's); the daily mail explorer once it shows its list.</summary>
+    Public Function OpenDailyMail(explorer As Form) As Control
+        Dim root = OnUi(explorer, Function() DocumentJobsTry.Tree(explorer).Nodes.Cast(Of DevComponents.AdvTree.Node)().First(Function(n) n.Text.StartsWith("Daily mail")))
+        ScreenSteps.ClickNode(root)
+        Dim list As Control = Nothing
+        DocumentJobsTry.WaitUntil(Function() OnUi(explorer, Function()
+                                                                list = CType(Member(explorer, "DailyMailExplorer"), Control)
+                                                                Return list IsNot Nothing AndAlso list.Visible AndAlso Items(list).Any()
+                                                            End Function))
+        If list Is Nothing Then Throw New InvalidOperationException("no daily mail explorer")
+        Return list
+    End Function
+
+    ''' <summary>
+    ''' Clicks the row of the daily mail explorer named name and waits until it is selected; a click that
+    ''' the grid let pass right after the list was shown (under Mono the first one often is) is made again,
+    ''' as a user clicks again.
+    ''' </summary>
+    Public Sub ClickItem(list As Object, name As String)
+        Dim grid = CType(Member(list, "MainGrid"), DataGridView)
+        For attempt = 1 To 3
+            ScreenSteps.ClickRow(grid, Items(list).IndexOf(name))
+            DocumentJobsTry.WaitUntil(Function() OnUi(grid, Function() grid.SelectedRows.Count = 1 AndAlso CStr(list.GetOuItemByRowIndex(grid.SelectedRows(0).Index).ItemName) = name), 20)
+            If OnUi(grid, Function() grid.SelectedRows.Count = 1) Then Exit For
+        Next
+    End Sub
+
+    ''' <summary>The names of the rows the daily mail explorer lists.</summary>
+    Public Function Items(list As Object) As List(Of String)
+        Return OnUi(CType(list, Control), Function() Enumerable.Range(0, CInt(list.RowsCount)).Select(Function(i) CStr(list.GetOuItemByRowIndex(i).ItemName)).ToList())
+    End Function
+End Module
 
 ''' <summary>
 ''' The try of the client behind its licence checks, run by ExplorerTests in a process of its own: it

@@ -36,6 +36,31 @@ Public Class ServerTests
     End Sub
 
     ''' <summary>
+    ''' The daily mail root, as the server's OU_LoadVirtualLevel gives it: none from the stand-in started
+    ''' without a licence (its plain start); from one started behind the licence (its XML form handed on),
+    ''' ahead of the organisation roots, named with the count of its two documents, the node that
+    ''' NodeBase.IsDailyMailNode knows.
+    ''' </summary>
+    <Fact>
+    Public Sub DailyMailRootIsServedOnlyBehindTheLicence()
+        Dim provider = Providers.WebService.Provider.Create(Session.WebServiceSession.Create())
+        Users.User.LoadByPassword(provider, "demo", "demo", "")
+        Assert.DoesNotContain(Nodes.NodeBase.LoadTreeLevel(provider, 0, NodeType.Non_Specified, NodeType.Non_Specified), Function(n) n.Name.StartsWith("Daily mail"))
+        Dim port = ServerStandIn.FreePort()
+        Dim licensed = ServerStandIn.Start(port, ServerStandIn.CopyData(), licenceXml:=ExplorerTry.LicenceXml())
+        Try
+            Global.GartaNia.ApplicationContext.CreateWebServerApplicationContext("http://127.0.0.1:" & port, "http://127.0.0.1:" & port)
+            provider = Providers.WebService.Provider.Create(Session.WebServiceSession.Create())
+            Users.User.LoadByPassword(provider, "demo", "demo", "")
+            Dim roots = Nodes.NodeBase.LoadTreeLevel(provider, 0, NodeType.Non_Specified, NodeType.Non_Specified)
+            Assert.Equal({"Daily mail (2)", "Example Ltd", "Recycle bin", "Favourites"}, roots.Select(Function(n) n.Name))
+            Assert.True(roots(0).IsDailyMailNode)
+        Finally
+            If Not licensed.HasExited Then licensed.Kill()
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' The CVR register's address, account and password (703-705), stored nowhere yet: each loads
     ''' as its default of the class the register's reader casts it to, is saved and reads back.
     ''' </summary>
