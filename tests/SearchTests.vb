@@ -50,8 +50,8 @@ Public Class SearchTests
             Assert.Contains("search tab columns: @General_Name 2026-0002 Annual accounts | @Search_Relevance 100 | @General_LastEdited 2026-11-02 09:15:00Z; " &
                             "@General_Name Balance sheet 2025 | @Search_Relevance 100 | @General_LastEdited 2026-11-02 09:15:00Z", output)
             Assert.Contains("search tab everything, 5 a page: 2026-0001 Office lease, 2026-0002 Annual accounts, Lease agreement, Floor plan, Balance sheet 2025 (2 pages)", output)
-            Assert.Contains("search tab page 2: Standard letter, Reminder, Draft lease amendment" & vbLf, output)
-            Assert.Contains("search tab Previous, Next: 2026-0001 Office lease, 2026-0002 Annual accounts, Lease agreement, Floor plan, Balance sheet 2025 / Standard letter, Reminder, Draft lease amendment" & vbLf, output)
+            Assert.Contains("search tab page 2: Standard letter, Reminder, Draft lease amendment, Offer from Nordic Print, Parking permit application" & vbLf, output)
+            Assert.Contains("search tab Previous, Next: 2026-0001 Office lease, 2026-0002 Annual accounts, Lease agreement, Floor plan, Balance sheet 2025 / Standard letter, Reminder, Draft lease amendment, Offer from Nordic Print, Parking permit application" & vbLf, output)
             Assert.Contains("search tab 'lease' by title: 2026-0001 Office lease, Draft lease amendment, Lease agreement" & vbLf, output)
             Assert.Contains("search tab 'lease' by title descending: Lease agreement, Draft lease amendment, 2026-0001 Office lease" & vbLf, output)
             ' The sort box still shows the chosen entry once each search has reloaded the result boxes.

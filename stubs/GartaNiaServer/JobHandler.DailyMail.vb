@@ -35,6 +35,9 @@ Partial Public Class JobHandler
             result.Remove(root)
             Return result
         End If
+        ' Ahead of the organisation roots, where the server's code puts it.
+        result.Remove(root)
+        result.Insert(0, root)
         Dim count As Integer = DailyMailDocuments().Count()
         If count > 0 Then
             root.SetAttributeValue("name", String.Format("{0} ({1})", CStr(root.Attribute("name")), count))
