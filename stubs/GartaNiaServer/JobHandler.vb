@@ -14,14 +14,22 @@ Partial Public Class JobHandler
     Private Const NODETYPE_DOCUMENT As Integer = 5
 
     Private ReadOnly _Data As DataStore
+    ' The licence object a test's or a try's start handed on (Program.vb); Nothing on a plain start.
+    Private ReadOnly _Licence As GartaNia.Fundamentals.Model.License.License
     ' Sessions seen, by the InstanceGUID of the header: who used it and when.
     Private ReadOnly _Sessions As New Dictionary(Of String, DateTime)(StringComparer.OrdinalIgnoreCase)
     Private ReadOnly _SessionUsers As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
     Private ReadOnly _LoggedOutUsers As New HashSet(Of String)
 
-    Public Sub New(ByVal data As DataStore)
+    Public Sub New(ByVal data As DataStore, ByVal licence As GartaNia.Fundamentals.Model.License.License)
         _Data = data
+        _Licence = licence
     End Sub
+
+    ''' <summary>Whether the licence holds the module (its own HasModule); without a licence none.</summary>
+    Public Function HasModule(ByVal type As GartaNia.Fundamentals.Model.License.LicenseType) As Boolean
+        Return _Licence IsNot Nothing AndAlso _Licence.HasModule(type)
+    End Function
 
     ''' <summary>
     ''' AvailabilityResult.Available (0): the data file has been read.
@@ -181,9 +189,12 @@ Partial Public Class JobHandler
                 If journalLevel IsNot Nothing Then Return ListAnswer(journalLevel)
                 Dim taskListLevel As IEnumerable(Of XElement) = TaskListTreeLevel(p)
                 If taskListLevel IsNot Nothing Then Return ListAnswer(taskListLevel)
+                Dim dailyMailLevel As IEnumerable(Of XElement) = DailyMailTreeLevel(p)
+                If dailyMailLevel IsNot Nothing Then Return ListAnswer(dailyMailLevel)
                 ' A level of the templates (nodeType Template) holds the template documents too.
                 ' The favourites node holds the caller's favourite folders (JobHandler.Shortcuts.vb).
-                Return ListAnswer(WithFavouriteFolders(TreeLevel(CInt(P_(p, "parentId")), CInt(P_(p, "parentType")), P_(p, "showDocuments") = "1" OrElse P_(p, "nodeType") = NODETYPE_TEMPLATE), p, caller))
+                ' The top level holds the daily mail root as the licence allows (JobHandler.DailyMail.vb).
+                Return ListAnswer(WithDailyMailRoot(WithFavouriteFolders(TreeLevel(CInt(P_(p, "parentId")), CInt(P_(p, "parentType")), P_(p, "showDocuments") = "1" OrElse P_(p, "nodeType") = NODETYPE_TEMPLATE), p, caller)))
             Case "NodeBase_LoadByIdAndType"
                 Return ObjectAnswer(WithHasChildren(_Data.Nodes.FirstOrDefault(Function(n) CStr(n.Attribute("id")) = P_(p, "id") AndAlso CStr(n.Attribute("nodeType")) = P_(p, "nodeType")), True))
             Case "OrganizationalUnitLoadById"
@@ -352,6 +363,10 @@ Partial Public Class JobHandler
             ' ---- the unused database indexes the client reports to the licence service (JobHandler.LicenseService.vb) ----
             Case "Indexing_UnusedIndexes_RunAnalyzer"
                 Return RunUnusedIndexesJob(name)
+
+            ' ---- the daily mail's count (JobHandler.DailyMail.vb) ----
+            Case "GetDailyMailDocumentsCount"
+                Return DailyMailDocuments().Count().ToString()
 
             ' ---- the server's general data: its version, and the session's admin mode ----
             Case "Invariant_Check_ServerVersion"
