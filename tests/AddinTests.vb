@@ -114,13 +114,16 @@ Public Class AddinTests
         StartServer()
     End Sub
 
+    ''' <summary>The licence's XML form the stand-in is started behind (ExplorerTry.LicenceXml), or Nothing.</summary>
+    Private _licenceXml As String
+
     ''' <summary>The stand-in on this test's data (it reads a mail filed by a Windows, single sign-on, client from the path the client names).</summary>
     Private Sub StartServer()
         _server = ServerStandIn.Start(_port, _data, Sub(line)
                                                         SyncLock _serverOutput
                                                             _serverOutput.AppendLine(line)
                                                         End SyncLock
-                                                    End Sub, ioMap:=True)
+                                                    End Sub, ioMap:=True, licenceXml:=_licenceXml)
     End Sub
 
     ''' <summary>The stand-in restarted on this test's data as change leaves it.</summary>
@@ -213,6 +216,38 @@ Public Class AddinTests
         Dim version = records.Elements("DocumentVersion").Single(Function(v) CStr(v.Attribute("documentId")) = CStr(attachment.Attribute("id")))
         Dim content = records.Elements("DocumentContent").Single(Function(c) CStr(c.Attribute("path")) = CStr(version.Attribute("contentPath")))
         Assert.Equal(Enumerable.Range(0, 300).Select(Function(i) CByte(i Mod 256)).ToArray(), Convert.FromBase64String(CStr(content.Attribute("content"))))
+    End Sub
+
+    ' The daily mail, the stand-in started behind the licence (its DocumentEditor module): the save
+    ' wizard's tree offers the daily mail first; the host checks it, then Next and Finish. The mail is
+    ' a document of the daily mail (parent 84 of type DailyMailFolder, no file), its attachment a
+    ' document below it, and the daily mail's count, asked as the client asks it, holds the mail.
+    <Fact>
+    Public Sub SavingAMailIntoTheDailyMailFilesItThereAndCountsIt()
+        UseSingleSignOn()
+        _licenceXml = ExplorerTry.LicenceXml()
+        ChangeData(Sub(store)
+                   End Sub)
+        Dim output = RunHost("--pick", "Daily mail", SaveButtonId)
+        Assert.Contains("the host checked ""Daily mail"" in the wizard's tree", output)
+        Dim nodes = XDocument.Load(_data).Root.Element("nodes").Elements("Document")
+        Dim message = Assert.Single(nodes, Function(d) CStr(d.Attribute("name")) = "Offer for case 2024-117")
+        Assert.Equal({"84", "24", "-1"}, {"parent", "parentNodeType", "FileID"}.Select(Function(a) CStr(message.Attribute(a))))
+        Dim attachment = Assert.Single(nodes, Function(d) CStr(d.Attribute("name")) = "Offer")
+        Assert.Equal({CStr(message.Attribute("id")), "5", "-1"}, {"parent", "parentNodeType", "FileID"}.Select(Function(a) CStr(attachment.Attribute(a))))
+
+        Dim contexts = {Global.GartaNia.ApplicationContext.CurrentWebServer, Global.GartaNia.ApplicationContext.CurrentCustomWebServer}
+        Try
+            Global.GartaNia.ApplicationContext.CreateWebServerApplicationContext("http://127.0.0.1:" & _port, "http://127.0.0.1:" & _port)
+            Dim anonymous = Fundamentals.Model.Providers.WebService.Provider.Create(Fundamentals.Model.Session.WebServiceSession.Create())
+            Dim demo = Fundamentals.Model.Users.User.LoadByPassword(anonymous, Account, Password, "")
+            Dim provider = Fundamentals.Model.Providers.WebService.Provider.Create(Fundamentals.Model.Session.WebServiceSession.Create(), demo, Account, Password)
+            ' The two daily mail documents the data ships, and the mail.
+            Assert.Equal(3, Fundamentals.Model.Document.GetDailyMailDocumentsCount(provider))
+        Finally
+            Global.GartaNia.ApplicationContext.CurrentWebServer = contexts(0)
+            Global.GartaNia.ApplicationContext.CurrentCustomWebServer = contexts(1)
+        End Try
     End Sub
 
     ''' <summary>The add-in's single sign-on on: this test's client configuration names the Windows sign-in server too.</summary>

@@ -125,7 +125,7 @@ Partial Public Class ImportEMail
                 CheckedNodes(0).NodeType = NodeType.UnassignedDocuments OrElse
                 CheckedNodes(0).NodeType = NodeType.UnclassifiedDocuments OrElse
                 CheckedNodes(0).NodeType = NodeType.ArchiveRuleAttachmentsNode OrElse
-                (CheckedNodes(0).NodeType = NodeType.VirtualNode AndAlso DirectCast(CheckedNodes(0), VirtualNode).VirtualNodeType <> VirtualNodeType.PDFFolder) Then
+                (CheckedNodes(0).NodeType = NodeType.VirtualNode AndAlso DirectCast(CheckedNodes(0), VirtualNode).VirtualNodeType <> VirtualNodeType.PDFFolder AndAlso Not CheckedNodes(0).IsDailyMailNode) Then
                         WizardPage1.NextButtonEnabled = DevComponents.DotNetBar.eWizardButtonState.False
                         WizardPage2.FinishButtonEnabled = DevComponents.DotNetBar.eWizardButtonState.False
                     End If

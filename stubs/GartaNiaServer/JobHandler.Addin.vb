@@ -5,7 +5,9 @@
 ' of the server by its type, the automatic file creations of the integrations and the signers'
 ' role types (the signing pane). Its ribbon's document jobs: the usage it logs (most recently used),
 ' a new check-out, whether a document was deleted, the document states, the form fields a
-' distribution merge offers and the documents of an id list that a mail gets attached (check-in, undo and number series: JobHandler.Documents.vb). All from the data file: what was stored is what is loaded.
+' distribution merge offers and the documents of an id list that a mail gets attached (check-in, undo and number series: JobHandler.Documents.vb).
+' Its save wizard's tree: the add-in's root list, the daily mail root first as the licence allows.
+' All from the data file: what was stored is what is loaded.
 Partial Public Class JobHandler
 
     ''' <summary>
@@ -41,6 +43,25 @@ Partial Public Class JobHandler
                 Return ListAnswer(P_(p, "idList").Split(","c).Select(Function(id) _Data.FindRecord("Document", "id", id.Trim())).Where(Function(d) d IsNot Nothing))
         End Select
         Return Nothing
+    End Function
+
+    ' The add-in's root list: a tree level of TreeType.OutlookLoadOnlyMyFiles (101) asked with NodeType.RootNode (7).
+    Private Const TREETYPE_OUTLOOK_ROOTS As String = "101"
+    Private Const NODETYPE_ROOT As String = "7"
+
+    ''' <summary>
+    ''' The add-in's root list (the server's Outlook_LoadTreeLevel): the organisation roots, and first
+    ''' the daily mail root (the data's virtual node 84, without a count) when the licence holds the
+    ''' DocumentEditor module (the server's AddDailyMailRootNode). Nothing for any other level.
+    ''' </summary>
+    Private Function AddinRootLevel(ByVal p As Dictionary(Of String, String), ByVal caller As CallContext) As IEnumerable(Of XElement)
+        If P_(p, "treeType") <> TREETYPE_OUTLOOK_ROOTS OrElse P_(p, "nodeType") <> NODETYPE_ROOT Then Return Nothing
+        Dim level As List(Of XElement) = WithFavouriteFolders(TreeLevel(0, 0, False), p, caller).ToList()
+        Dim root As XElement = level.FirstOrDefault(AddressOf IsDailyMailRoot)
+        If root Is Nothing Then Return level
+        level.Remove(root)
+        If HasModule(GartaNia.Fundamentals.Model.License.LicenseType.DocumentEditor) Then level.Insert(0, root)
+        Return level
     End Function
 
     ''' <summary>The document is checked out to the user, its copy at checkOutPath (node and record).</summary>

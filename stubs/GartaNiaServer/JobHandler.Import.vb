@@ -2,7 +2,7 @@
 ' import wizard of the client and the Outlook add-in), and for the tables and document store of its
 ' database behind them: the content uploaded in packages (DocumentContent records: path,
 ' extension, size, mD5 and the bytes in base64), the documents created from it (Document records,
-' a Document node in the tree and a first DocumentVersion that points at the content), the paths
+' a Document node in the tree, or in the daily mail, and a first DocumentVersion that points at the content), the paths
 ' of tree nodes, where a sender's mail was filed (DestinationLog records), the responsible form
 ' field, and what the wizard reads when it opens (the user's preferences, document directions and
 ' types, Outlook exclusions). What the client uploads and creates is what it loads.
@@ -161,7 +161,8 @@ Partial Public Class JobHandler
         Dim parentId As String = CStr(document.Attribute("parentId"))
         Dim parentType As String = CStr(document.Attribute("parentType"))
         Dim parent As XElement = _Data.Nodes.FirstOrDefault(Function(n) CStr(n.Attribute("id")) = parentId AndAlso CStr(n.Attribute("nodeType")) = parentType)
-        If parent Is Nothing Then
+        ' The daily mail (parent 84 of type DailyMailFolder) is no node of the tree.
+        If parent Is Nothing AndAlso Not (parentId = VIRTUALNODE_DAILYMAIL AndAlso parentType = NODETYPE_DAILYMAILFOLDER) Then
             Return ExceptionAnswer("ParentIsMissingException", String.Format("The parent {0} (type {1}) of the document does not exist.", parentId, parentType), String.Empty)
         End If
         Dim content As XElement = _Data.FindRecord("DocumentContent", "path", CStr(document.Attribute("contentPath")))

@@ -191,6 +191,8 @@ Partial Public Class JobHandler
                 If taskListLevel IsNot Nothing Then Return ListAnswer(taskListLevel)
                 Dim dailyMailLevel As IEnumerable(Of XElement) = DailyMailTreeLevel(p)
                 If dailyMailLevel IsNot Nothing Then Return ListAnswer(dailyMailLevel)
+                Dim addinRoots As IEnumerable(Of XElement) = AddinRootLevel(p, caller)
+                If addinRoots IsNot Nothing Then Return ListAnswer(addinRoots)
                 ' A level of the templates (nodeType Template) holds the template documents too.
                 ' The favourites node holds the caller's favourite folders (JobHandler.Shortcuts.vb).
                 ' The top level holds the daily mail root as the licence allows (JobHandler.DailyMail.vb).

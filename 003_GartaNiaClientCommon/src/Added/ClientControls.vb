@@ -305,11 +305,17 @@ Namespace Global.GartaNia.Client.UI.GartaniaTreeView
             Return node
         End Function
 
-        ''' <summary>Loads the top level (under ParentId/ParentType) again.</summary>
+        ''' <summary>
+        ''' Loads the top level (under ParentId/ParentType) again; in the add-in's save wizard (IsDailyMailAllowed,
+        ''' set by FillOutlookAddinTree) the add-in's root list, with the mail's recipients and its destination.
+        ''' </summary>
         Public Sub RefreshWholeTree()
             Nodes.Clear()
             If Provider Is Nothing Then Return
-            For Each model As Global.GartaNia.Fundamentals.Model.Nodes.NodeBase In Global.GartaNia.Fundamentals.Model.Nodes.NodeBase.LoadTreeLevel(Provider, ParentId, ParentType, Global.GartaNia.Fundamentals.Enums.NodeType.Unknown, showShortCuts:=ShowFileShortCuts)
+            Dim level = If(IsDailyMailAllowed, Global.GartaNia.Fundamentals.Model.Nodes.NodeBase.LoadTreeLevel(Provider, 0, Global.GartaNia.Fundamentals.Enums.NodeType.None, Global.GartaNia.Fundamentals.Enums.NodeType.RootNode, Global.GartaNia.Fundamentals.Enums.TreeType.OutlookLoadOnlyMyFiles,
+                searchText:=SearchText, destinationFolderId:=ParentId, destinationFolderType:=ParentType, showShortCuts:=ShowFileShortCuts),
+                Global.GartaNia.Fundamentals.Model.Nodes.NodeBase.LoadTreeLevel(Provider, ParentId, ParentType, Global.GartaNia.Fundamentals.Enums.NodeType.Unknown, showShortCuts:=ShowFileShortCuts))
+            For Each model As Global.GartaNia.Fundamentals.Model.Nodes.NodeBase In level
                 Nodes.Add(CreateTreeNode(model))
             Next
         End Sub

@@ -4,7 +4,8 @@
 ' login form gets the account and password given with --login and its OK button is clicked; in a tree
 ' of GartaNia items the item named with --pick is checked before OK; a wizard
 ' (the save wizard) is taken through its pages with its Next button and ended with Finish once that
-' is enabled, as a person who accepts what the wizard proposes; any other form (a message, an error)
+' is enabled, as a person who accepts what the wizard proposes (with --pick, after checking that
+' item at the top of the wizard's tree of locations); any other form (a message, an error)
 ' is closed with its accept button, else its cancel button, else closed.
 ' Office and the add-in framework would not do this; the example says so in its output.
 
@@ -116,6 +117,7 @@ Module Dialogs
     Private Sub AnswerWizard(ByVal form As Form, ByVal wizard As DevComponents.DotNetBar.Wizard)
         Dim deadline As Date = Date.Now.AddMinutes(1)
         Dim finished As Boolean = False
+        Dim picked As Boolean = False
         While Date.Now < deadline
             Threading.Thread.Sleep(500)
             Dim done As Boolean = False
@@ -127,6 +129,7 @@ Module Dialogs
                             Return
                         End If
                         If finished Then Return
+                        If Pick IsNot Nothing AndAlso Not picked Then picked = PickInWizard(form)
                         Dim page As Integer = wizard.WizardPages.IndexOf(wizard.SelectedPage)
                         Dim canGoOn As Boolean = wizard.NextButtonControl.Enabled AndAlso wizard.NextButtonControl.Visible AndAlso page < wizard.WizardPages.Count - 1
                         If wizard.FinishButtonControl.Enabled AndAlso Not canGoOn Then
@@ -153,6 +156,16 @@ Module Dialogs
         Catch ex As Exception
         End Try
     End Sub
+
+    ''' <summary>The item named with --pick checked in the wizard's tree of locations once the tree shows it (False while it does not).</summary>
+    Private Function PickInWizard(ByVal form As Form) As Boolean
+        Dim tree As TreeView = AllControls(form).OfType(Of TreeView)().FirstOrDefault(Function(t) t.CheckBoxes AndAlso t.Visible AndAlso t.Nodes.Count > 0)
+        Dim picked As TreeNode = If(tree Is Nothing, Nothing, tree.Nodes.Cast(Of TreeNode)().FirstOrDefault(Function(n) n.Text = Pick))
+        If picked Is Nothing Then Return False
+        picked.Checked = True
+        Console.WriteLine("  the host checked """ & Pick & """ in the wizard's tree (a person's answer, not Office's)")
+        Return True
+    End Function
 
     Private Sub CloseForm(ByVal form As Form)
         Dim button As IButtonControl = If(form.AcceptButton, form.CancelButton)
