@@ -6,13 +6,26 @@ Public Class CommandLineTests
 
     <Fact>
     Public Sub DnoLink_LocatesItsDocumentInItsFileWithoutAnError()
-        Dim dno = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".dno")
-        Gartania.EmailHelperFunctions.DnoLink.CreateDno(CInt(GartaNia.Fundamentals.Enums.TableId.Document), "",
-            GartaNia.Fundamentals.Enums.TypeDNOShortcutAction.Locate, 1002).Save(dno)
-        Dim output = Start(ServerStandIn.CopyData(), "DnoStart", dno)
+        Dim output = Start(ServerStandIn.CopyData(), "DnoStart", LocateDno(1002))
         Assert.Contains("located: 2026-0002 Annual accounts / Balance sheet", output)
         Assert.Contains("messages: none", output)
     End Sub
+
+    ''' <summary>A .dno of a daily mail document (in no file yet) opens the daily mail view with the document selected.</summary>
+    <Fact>
+    Public Sub DnoLink_OfADailyMailDocumentOpensTheDailyMailViewWithItSelected()
+        Dim output = Start(ServerStandIn.CopyData(), "DnoStart", LocateDno(1501))
+        Assert.Contains("located: Daily mail (2) / Parking permit application", output)
+        Assert.Contains("messages: none", output)
+    End Sub
+
+    ''' <summary>A .dno link (in a file of its own) that locates the document recordId.</summary>
+    Private Shared Function LocateDno(recordId As Integer) As String
+        Dim dno = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".dno")
+        Gartania.EmailHelperFunctions.DnoLink.CreateDno(CInt(GartaNia.Fundamentals.Enums.TableId.Document), "",
+            GartaNia.Fundamentals.Enums.TypeDNOShortcutAction.Locate, recordId).Save(dno)
+        Return dno
+    End Function
 
     <Fact>
     Public Sub SendTo_OpensTheImportWizardThatImportsTheFileWhereTheUserPutsIt()
@@ -42,7 +55,7 @@ Public Class CommandLineTests
     ''' <summary>The client started with arguments against a stand-in on data; what the job printed.</summary>
     Private Shared Function Start(data As String, job As String, ParamArray arguments As String()) As String
         Dim port = ServerStandIn.FreePort()
-        Dim server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("CommandLineTests.server.log"))
+        Dim server = ServerStandIn.Start(port, data, ServerStandIn.LogTo("CommandLineTests.server.log"), licenceXml:=ExplorerTry.LicenceXml())
         Try
             Return ExplorerTry.RunInOwnProcess(port, job, arguments)
         Finally
@@ -51,13 +64,20 @@ Public Class CommandLineTests
     End Function
 End Class
 
-''' <summary>After the start with a .dno link: the node and the rows selected in the main window, and the message boxes open.</summary>
+''' <summary>
+''' After the start with a .dno link: the node and the rows selected in the main window (in the daily mail view when it
+''' shows, else in the organisation's explorer), once there are any, and the message boxes open.
+''' </summary>
 Public Module DnoStartTry
     Public Sub Run(explorer As System.Windows.Forms.Form)
         Dim tree = CType(ExplorerTry.Member(explorer, "OUTree"), DevComponents.AdvTree.AdvTree)
-        Dim grid As Object = ExplorerTry.Member(explorer, "OUTreeExplorer")
-        Console.WriteLine("located: " & ExplorerTry.OnUi(explorer, Function() tree.SelectedNode.Text & " / " &
-            String.Join(", ", CType(grid.SelectedItemsToNodes(), IEnumerable(Of GartaNia.Fundamentals.Model.Nodes.NodeBase)).Select(Function(n) n.Name))))
+        Dim selected = Function() ExplorerTry.OnUi(explorer, Function()
+                                                                 Dim dailyMail = CType(ExplorerTry.Member(explorer, "DailyMailExplorer"), System.Windows.Forms.Control)
+                                                                 Dim grid As Object = If(dailyMail IsNot Nothing AndAlso dailyMail.Visible, dailyMail, ExplorerTry.Member(explorer, "OUTreeExplorer"))
+                                                                 Return If(grid Is Nothing, "", String.Join(", ", CType(grid.SelectedItemsToNodes(), IEnumerable(Of GartaNia.Fundamentals.Model.Nodes.NodeBase)).Select(Function(n) n.Name)))
+                                                             End Function)
+        DocumentJobsTry.WaitUntil(Function() selected() <> "")
+        Console.WriteLine("located: " & ExplorerTry.OnUi(explorer, Function() tree.SelectedNode?.Text) & " / " & selected())
         Dim boxes = System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
         Console.WriteLine("messages: " & If(boxes.Count = 0, "none", String.Join(" | ", boxes.Select(Function(b) ExplorerTry.Texts(b)))))
     End Sub

@@ -343,6 +343,10 @@ Partial Public Class JobHandler
                  "OrganizationalUnitDelete", "LoadAllRelatedTemplates", "CreateDocumentFromTemplateServer"
                 Return RunMoveJob(name, p, caller)
 
+            ' ---- whether the user may see a document of the daily mail (JobHandler.DailyMailOpen.vb) ----
+            Case "CanViewDailyMailDocument"
+                Return RunDailyMailOpenJob(name, p)
+
             ' ---- what the user may do on a record (JobHandler.Permission.vb) ----
             Case "LoadPermission", "HasPermission"
                 Return RunPermissionJob(name, p, caller)

@@ -58,11 +58,16 @@ Namespace ActionModel
 
         ''' <summary>
         ''' Whether the current user may see the document: it must exist, not be deleted, and the
-        ''' user must have the view function on it.
+        ''' user must have the view function on it (on a daily mail document, the daily mail's licence
+        ''' module and the server's CanViewDailyMailDocument decide).
         ''' </summary>
         Public Shared Function CanViewDocument(document As Fundamentals.Model.Document) As ReasonForbiddenShow
             If document Is Nothing Then Return ReasonForbiddenShow.NotExist
             If document.Deleted Then Return ReasonForbiddenShow.DiscardedDocument
+            If document.IsNotJournalizedDailyMailDocument Then
+                If Not Common.MyApplication.License.HasModule(Fundamentals.Model.License.LicenseType.DailyMail) Then Return ReasonForbiddenShow.DailyMailDocumentAndNoLicense
+                Return If(Fundamentals.Model.Document.CanViewDailyMailDocument(Common.MyApplication.Provider, document.Id, Common.MyApplication.Provider.UserId), ReasonForbiddenShow.None, ReasonForbiddenShow.DailyMailDocument)
+            End If
             Dim permission As ClientObjects.Permission = CommonFunctions.DocumentPermission(document.Id)
             If permission Is Nothing OrElse Not permission.HasPermission(Fundamentals.Enums.Function.Document_View) Then
                 Return ReasonForbiddenShow.NoPermission

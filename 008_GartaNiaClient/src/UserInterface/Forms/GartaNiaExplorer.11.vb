@@ -428,6 +428,9 @@ Partial Public Class GartaNiaExplorer
         If MediaExplorer IsNot Nothing AndAlso MediaExplorer.Visible AndAlso MediaExplorer.SelectedItemsCount > 0 Then
             ccpAction.Type = MediaExplorer.SelectedControl.OUItem.Type
             ccpAction.Explorer = MediaExplorer
+        ElseIf IsDailyMailExplorerSelected() Then
+            ccpAction.Type = OUItem.Type
+            ccpAction.Explorer = DailyMailExplorer
         ElseIf OUTreeExplorer IsNot Nothing AndAlso OUTreeExplorer.Visible AndAlso OUTree IsNot Nothing AndAlso OUTree.Focused = False AndAlso OUTreeExplorer.SelectedItems.Count > 0 Then
             ccpAction.Type = OUTreeExplorer.SelectedItem.Type
             ccpAction.Explorer = OUTreeExplorer
