@@ -58,6 +58,8 @@ Public Class ExplorerTests
             Assert.Contains("daily mail list: Offer from Nordic Print, Parking permit application", output)
             Assert.Contains("details: Offer from Nordic Print / Printing of the annual report, 500 copies", output)
             Assert.Contains("ribbon for Offer from Nordic Print: properties True, check out True", output)
+            Assert.Contains("moved: documents of 2026-0002 Annual accounts: Offer from Nordic Print, Balance sheet", output)
+            Assert.Matches("daily mail after the move: \S.* \(1\): Parking permit application\r?\n", output)
         Finally
             If Not server.HasExited Then server.Kill()
         End Try
@@ -72,7 +74,8 @@ Public Module DailyMailTry
 
     Public Sub Run(explorer As Form)
         Dim steps As New List(Of KeyValuePair(Of String, Action(Of Form))) From {
-            New KeyValuePair(Of String, Action(Of Form))("ShowDailyMail", AddressOf ShowDailyMail)}
+            New KeyValuePair(Of String, Action(Of Form))("ShowDailyMail", AddressOf ShowDailyMail),
+            New KeyValuePair(Of String, Action(Of Form))("MoveIntoFile", AddressOf MoveIntoFile)}
         For Each [step] In steps
             Try
                 [step].Value.Invoke(explorer)
@@ -94,6 +97,31 @@ Public Module DailyMailTry
         Dim checkOut = CType(Member(explorer, "CheckOutButtonItem"), DevComponents.DotNetBar.BaseItem)
         DocumentJobsTry.WaitUntil(Function() OnUi(explorer, Function() properties.Enabled AndAlso checkOut.Enabled), 10)
         Console.WriteLine("ribbon for Offer from Nordic Print: properties {0}, check out {1}", OnUi(explorer, Function() properties.Visible AndAlso properties.Enabled), OnUi(explorer, Function() checkOut.Visible AndAlso checkOut.Enabled))
+    End Sub
+
+    ''' <summary>
+    ''' A daily mail document cut from the list (its row clicked, Ctrl+X) and pasted on a file of the tree (its node
+    ''' clicked, Ctrl+V): the file lists it; the daily mail root clicked again and Refresh pressed: its list and count.
+    ''' </summary>
+    Private Sub MoveIntoFile(explorer As Form)
+        Dim list = OpenDailyMail(explorer)
+        ClickItem(list, "Offer from Nordic Print")
+        UserInput.Keys("ctrl+x")
+        DocumentJobsTry.WaitUntil(Function() GartaNia.Functions.CopyCutPasteMoveOperations.CopyCutPasteCache.CopyCutPasteList.Count > 0, 10)
+        DocumentJobsTry.SelectNode(explorer, "Example Ltd", "Finance", "2026-0002 Annual accounts")
+        UserInput.Keys("ctrl+v")
+        Dim box As Form = Nothing
+        Dim filed = DocumentJobsTry.WaitForText(Function()
+                                                    box = Application.OpenForms.Cast(Of Form)().ToList().FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm" AndAlso f.Visible)
+                                                    Return If(box Is Nothing, DocumentJobsTry.GridItems(explorer), "message: " & DocumentJobsTry.FormText(box))
+                                                End Function, "Offer from Nordic Print")
+        Console.WriteLine("moved: " & filed)
+        If box IsNot Nothing Then DocumentJobsTry.Answer(box, "OK")
+        list = OpenDailyMail(explorer)
+        DocumentJobsTry.Click(explorer, "RefreshButtonItem")
+        Dim root = Function() OnUi(explorer, Function() DocumentJobsTry.Tree(explorer).Nodes(0).Text)
+        DocumentJobsTry.WaitUntil(Function() Not root().EndsWith("(2)"), 10)
+        Console.WriteLine("daily mail after the move: {0}: {1}", root(), String.Join(", ", Items(list)))
     End Sub
 
     ''' <summary>Clicks the daily mail root (its name starts with the daily mail's); the daily mail explorer once it shows its list.</summary>
