@@ -153,13 +153,18 @@ Public Module ExplorerTry
             job = job.Split("@"c)(0)
             If account <> Environment.UserName Then
                 Dim login = WaitForForm("LoginForm")
-                Threading.Thread.Sleep(1000)
-                UserInput.TypeInto(CType(login.GetType().GetField("_AccountTextBox", Flags).GetValue(login), TextBox), account)
+                Dim accountBox = CType(login.GetType().GetField("_AccountTextBox", Flags).GetValue(login), TextBox)
+                ' Typed once the box is shown and takes input.
+                DocumentJobsTry.WaitUntil(Function() OnUi(login, Function() accountBox.Visible AndAlso accountBox.Enabled), 60)
+                UserInput.WaitForInputTaken()
+                UserInput.TypeInto(accountBox, account)
                 UserInput.TypeInto(CType(login.GetType().GetField("_PasswordTextBox", Flags).GetValue(login), TextBox), account)
                 UserInput.Press(CType(login.Invoke(New Func(Of Object)(Function() login.AcceptButton)), Button))
             End If
             Dim explorer = WaitForForm("GartaNiaExplorer")
-            Threading.Thread.Sleep(5000)
+            ' The next step reads the organisation tree once it is loaded and the window idle (its Shown handled).
+            DocumentJobsTry.WaitUntil(Function() OnUi(explorer, Function() CType(explorer.GetType().GetProperty("OUTree", Flags).GetValue(explorer), DevComponents.AdvTree.AdvTree).Nodes.Count > 0), 60)
+            UserInput.WaitForInputTaken()
             If job <> "explorer" Then
                 ' Another test's job: the Run(explorer) of its module GartaNia.Tests.<job>Try.
                 GetType(ExplorerTry).Assembly.GetType("GartaNia.Tests." & job & "Try", True).GetMethod("Run").Invoke(Nothing, New Object() {explorer})

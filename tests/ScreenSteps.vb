@@ -18,7 +18,8 @@ Public Module ScreenSteps
                                    Return New Point(bounds.X + Math.Min(bounds.Width \ 2, 20), bounds.Y + bounds.Height \ 2)
                                End Function)
         UserInput.ClickAt(tree, where, twice)
-        Threading.Thread.Sleep(1000)
+        ' The click selects the node; what its selection shows is loaded with it.
+        DocumentJobsTry.WaitUntil(Function() OnUi(tree, Function() CType(tree, DevComponents.AdvTree.AdvTree).SelectedNode Is node), 60)
     End Sub
 
     ''' <summary>Clicks the node and expands it with a click on its plus sign (left of its text); its children once loaded.</summary>
@@ -36,10 +37,7 @@ Public Module ScreenSteps
                                                    Return New Point(9 + level * CType(tree, TreeView).Indent, node.Bounds.Y + node.Bounds.Height \ 2)
                                                End Function))
         End If
-        For wait = 1 To 10
-            Threading.Thread.Sleep(500)
-            If OnUi(node.TreeControl, Function() node.Expanded AndAlso Not node.Nodes.Cast(Of DevComponents.AdvTree.Node)().Any(Function(n) n.Name = "__dummy__")) Then Exit For
-        Next
+        DocumentJobsTry.WaitUntil(Function() OnUi(node.TreeControl, Function() node.Expanded AndAlso Not node.Nodes.Cast(Of DevComponents.AdvTree.Node)().Any(Function(n) n.Name = "__dummy__")), 60)
         Return OnUi(node.TreeControl, Function() node.Nodes.Cast(Of DevComponents.AdvTree.Node)().ToList())
     End Function
 
@@ -62,7 +60,7 @@ Public Module ScreenSteps
                                    Return New Point(cell.X + Math.Min(cell.Width \ 2, 30), row.Y + row.Height \ 2)
                                End Function)
         UserInput.ClickAt(grid, where, twice)
-        Threading.Thread.Sleep(1000)
+        DocumentJobsTry.WaitUntil(Function() OnUi(grid, Function() index < grid.Rows.Count AndAlso (grid.Rows(index).Selected OrElse grid.CurrentCellAddress.Y = index)), 60)
     End Sub
 
     ''' <summary>Right-clicks the grid's row and clicks the entry labelled text of the context menu it opens.</summary>
@@ -84,14 +82,18 @@ Public Module ScreenSteps
                                    Return menu.PointToScreen(New Point(bounds.X + bounds.Width \ 2, bounds.Y + bounds.Height \ 2))
                                End Function)
         Xdotool($"mousemove --sync {entry.X} {entry.Y} click 1")
-        Threading.Thread.Sleep(1500)
+        ' The entry's job has run (or opened its window) once its menu closed.
+        DocumentJobsTry.WaitUntil(Function() OnUi(grid, Function() Not menu.Visible), 60)
+        UserInput.WaitForInputTaken()
     End Sub
 
     Private Sub Xdotool(arguments As String)
+        UserInput.SpaceClicks()
         Using run = Process.Start(New ProcessStartInfo("xdotool", arguments) With {.UseShellExecute = False})
             run.WaitForExit(30000)
         End Using
-        Threading.Thread.Sleep(500)
+        UserInput.SpaceClicks(clicked:=True)
+        UserInput.WaitForInputTaken()
     End Sub
 
     ''' <summary>Presses the button of the window (or control) labelled text.</summary>
@@ -105,7 +107,9 @@ Public Module ScreenSteps
         Dim said = OnUi(box, Function() box.Text & ": " & CStr(Member(box, "msgbox_text")))
         Dim button = OnUi(box, Function() AllControls(box).OfType(Of Button)().First(Function(b) answer Is Nothing OrElse b.Text.Replace("&", "") = answer))
         UserInput.Press(button)
-        Threading.Thread.Sleep(2000)
+        ' The box closed, and what its answer started on the UI thread has run.
+        DocumentJobsTry.WaitClosed(box, 60)
+        UserInput.WaitForInputTaken()
         Return said
     End Function
 End Module

@@ -133,8 +133,9 @@ Public Module MultiSigningTry
     Public Sub Run(explorer As Form)
         SelectBalanceSheet(explorer)
         UserInput.Keys("ctrl+a")
-        Threading.Thread.Sleep(1000)
         Dim grid = Member(explorer, "OUTreeExplorer")
+        ' Read once every row of the list is selected (or after a minute, as it is then).
+        DocumentJobsTry.WaitUntil(Function() OnUi(explorer, Function() CInt(grid.SelectedItems.Count) = CInt(grid.RowsCount)), 60)
         Console.WriteLine("selected: " & OnUi(explorer, Function() CInt(grid.SelectedItems.Count)))
         PressItem(explorer, "RequestSigningButtonItem")
         Dim host As Form = Nothing

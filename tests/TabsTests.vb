@@ -216,17 +216,28 @@ Public Module TabsTry
         If parent IsNot Nothing AndAlso (view Is Nothing OrElse Not OnUi(window, Function() view.Visible)) Then
             PressShown(window, parent)
         End If
-        UserInput.Press(item)
-        Threading.Thread.Sleep(1500)
+        PressOnceShown(item)
+    End Sub
+
+    ''' <summary>Presses the item once it is shown and enabled (its tab or menu opens a while after the press before), within a minute.</summary>
+    Private Sub PressOnceShown(item As DevComponents.DotNetBar.BaseItem)
+        Dim stopAt = DateTime.Now.AddMinutes(1)
+        Do
+            Try
+                If Not item.Enabled AndAlso DateTime.Now < stopAt Then Throw New InvalidOperationException($"'{item.Name}' is disabled")
+                UserInput.Press(item)
+                Return
+            Catch ex As InvalidOperationException When DateTime.Now < stopAt AndAlso Not ex.Message.StartsWith("xdotool")
+                Threading.Thread.Sleep(200)
+            End Try
+        Loop
     End Sub
 
     ''' <summary>Clicks the sub item (by its text) of the menu button of that name, whose menu is opened first.</summary>
     Public Sub PressSubItem(explorer As Form, name As String, text As String)
         Dim button = CType(Member(explorer, name), DevComponents.DotNetBar.ButtonItem)
-        UserInput.Press(button)
-        Threading.Thread.Sleep(1000)
-        UserInput.Press(OnUi(explorer, Function() button.SubItems.Cast(Of DevComponents.DotNetBar.BaseItem)().First(Function(i) i.Text = text)))
-        Threading.Thread.Sleep(1500)
+        PressOnceShown(button)
+        PressOnceShown(OnUi(explorer, Function() button.SubItems.Cast(Of DevComponents.DotNetBar.BaseItem)().First(Function(i) i.Text = text)))
     End Sub
 
     ''' <summary>
@@ -294,7 +305,9 @@ Public Module TabsTry
         Dim tree = CType(Member(explorer, "OUTree"), DevComponents.AdvTree.AdvTree)
         Dim root = OnUi(explorer, Function() tree.Nodes(0))
         OpenChild(OpenChild(root, "Finance"), "2026-0002 Annual accounts")
-        Threading.Thread.Sleep(2000)
+        ' The explorer's list shows the file's documents.
+        Dim grid = Member(explorer, "OUTreeExplorer")
+        DocumentJobsTry.WaitUntil(Function() OnUi(explorer, Function() CInt(grid.RowsCount) > 0), 60)
         Return tree
     End Function
 

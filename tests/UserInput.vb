@@ -151,7 +151,24 @@ Public NotInheritable Class UserInput
     End Function
 
     Private Shared Sub ClickAt(p As Point, Optional twice As Boolean = False)
+        SpaceClicks()
         Xdotool($"mousemove --sync {p.X} {p.Y} click {If(twice, "--repeat 2 --delay 80 ", "")}1")
+    End Sub
+
+    Private Shared lastClick As DateTime
+
+    ''' <summary>
+    ''' Lets a double-click's time pass since the last click (noted when clicked) before the next: the program
+    ''' takes two clicks within it at the same point of their windows (two boxes of one size) for a double-click.
+    ''' </summary>
+    Friend Shared Sub SpaceClicks(Optional clicked As Boolean = False)
+        If clicked Then
+            lastClick = DateTime.Now
+            Return
+        End If
+        Dim since = DateTime.Now - lastClick
+        Dim interval = TimeSpan.FromMilliseconds(SystemInformation.DoubleClickTime + 100)
+        If since < interval Then Threading.Thread.Sleep(interval - since)
     End Sub
 
     Private Shared Function Quote(text As String) As String
@@ -162,6 +179,33 @@ Public NotInheritable Class UserInput
         Using run = Process.Start(New ProcessStartInfo("/bin/sh", "-c " & Quote("xdotool " & arguments)) With {.UseShellExecute = False})
             If Not run.WaitForExit(30000) OrElse run.ExitCode <> 0 Then Throw New InvalidOperationException("xdotool " & arguments & " failed")
         End Using
-        Threading.Thread.Sleep(300)
+        If arguments.Contains(" click ") Then SpaceClicks(clicked:=True)
+        WaitForInputTaken()
+    End Sub
+
+    ''' <summary>
+    ''' Waits (up to a minute a round) until the program's UI thread has handled the input xdotool sent:
+    ''' calls queued in turn on its front window have run, each after what the thread had read before it.
+    ''' Where the process shows no window of its own, nothing can be read and a short pause stays.
+    ''' </summary>
+    Friend Shared Sub WaitForInputTaken()
+        For round = 1 To 3
+            Dim window As Form = Nothing
+            Try
+                window = Application.OpenForms.Cast(Of Form)().ToList().LastOrDefault(Function(f) Not f.IsDisposed AndAlso f.IsHandleCreated AndAlso f.Visible)
+            Catch ex As InvalidOperationException
+                Continue For ' the list changed while it was read: the next round reads it again
+            End Try
+            If window Is Nothing Then
+                Threading.Thread.Sleep(300)
+                Return
+            End If
+            Try
+                window.BeginInvoke(New MethodInvoker(Sub()
+                                                     End Sub)).AsyncWaitHandle.WaitOne(60000)
+            Catch ex As Exception When TypeOf ex Is InvalidOperationException OrElse TypeOf ex Is ObjectDisposedException
+                ' The window closed while it was asked: the next round asks the one in front then.
+            End Try
+        Next
     End Sub
 End Class
