@@ -185,11 +185,13 @@ Public NotInheritable Class UserInput
 
     ''' <summary>
     ''' Waits (up to a minute a round) until the program's UI thread has handled the input xdotool sent:
-    ''' calls queued in turn on its front window have run, each after what the thread had read before it.
-    ''' Where the process shows no window of its own, nothing can be read and a short pause stays.
+    ''' calls queued in turn on its front window have run, each after what the thread had read before it
+    ''' (a moment left to it first, to read its display's events). Where the process shows no window of
+    ''' its own, nothing can be read and a short pause stays.
     ''' </summary>
     Friend Shared Sub WaitForInputTaken()
         For round = 1 To 3
+            Threading.Thread.Sleep(50)
             Dim window As Form = Nothing
             Try
                 window = Application.OpenForms.Cast(Of Form)().ToList().LastOrDefault(Function(f) Not f.IsDisposed AndAlso f.IsHandleCreated AndAlso f.Visible)
