@@ -206,12 +206,12 @@ Public Module AdministrationTry
         Dim button = CType(panel.GetType().GetProperty(buttonName, Flags).GetValue(panel), DevComponents.DotNetBar.ButtonItem)
         If Not OnUi(explorer, Function() panel.Visible) Then
             UserInput.Press(CType(ExplorerTry.Member(explorer, "StartButton"), DevComponents.DotNetBar.BaseItem))
-            Threading.Thread.Sleep(1000)
+            DocumentJobsTry.WaitUntil(Function() OnUi(explorer, Function() panel.Visible))
         End If
         ' A button of a menu button's menu (the context-menu editors): the menu is opened first.
         If TypeOf button.Parent Is DevComponents.DotNetBar.ButtonItem Then
             UserInput.Press(button.Parent)
-            Threading.Thread.Sleep(1000)
+            DocumentJobsTry.WaitUntil(Function() OnUi(explorer, Function() CType(button.Parent, DevComponents.DotNetBar.ButtonItem).Expanded))
         End If
         UserInput.Press(button)
     End Sub
@@ -243,7 +243,7 @@ Public Module AdministrationTry
         ' The cell clicked a second time: after a message box the first click selects it without giving the grid the keyboard.
         For attempt = 1 To 2
             UserInput.ClickAt(grid, where)
-            Threading.Thread.Sleep(700)
+            DocumentJobsTry.WaitUntil(Function() OnUi(form, Function() grid.CurrentCell IsNot Nothing AndAlso grid.CurrentCell.RowIndex = row AndAlso grid.CurrentCell.OwningColumn.Name = column), 10)
         Next
         UserInput.Keys("ctrl+a")
         UserInput.Type(CStr(value))
@@ -568,11 +568,18 @@ Public Module LogOutTry
         Console.WriteLine("others signed in before the log-out: " & OthersSignedIn(second))
         ClickPanelButton(explorer, "ActiveUsersButtonItem")
         Dim form = ExplorerTry.WaitForForm("ActiveUsersForm")
-        Console.WriteLine("active users with second: " & OnUi(form, Function() AllControls(form).OfType(Of Windows.Forms.Label)().First().Text))
+        ' The window asks the stand-in for the count as it loads: its label shows it once the answer came.
+        Dim count = Function() OnUi(form, Function() AllControls(form).OfType(Of Windows.Forms.Label)().First().Text)
+        DocumentJobsTry.WaitUntil(Function() count() <> "")
+        Console.WriteLine("active users with second: " & count())
         PressButton(form, "@General_Close")
+        DocumentJobsTry.WaitClosed(form)
+        Dim panel = CType(ExplorerTry.Member(explorer, "AdministrationPanel"), Windows.Forms.Control)
         UserInput.Press(CType(ExplorerTry.Member(explorer, "StartButton"), DevComponents.DotNetBar.BaseItem))
-        UserInput.Press(CType(ExplorerTry.Member(explorer, "ButtonUserBasicSettings"), DevComponents.DotNetBar.BaseItem))
-        Threading.Thread.Sleep(1000)
+        DocumentJobsTry.WaitUntil(Function() Not OnUi(explorer, Function() panel.Visible))
+        Dim user = CType(ExplorerTry.Member(explorer, "ButtonUserBasicSettings"), DevComponents.DotNetBar.ButtonItem)
+        UserInput.Press(user)
+        DocumentJobsTry.WaitUntil(Function() OnUi(explorer, Function() user.Expanded))
         UserInput.Press(CType(ExplorerTry.Member(explorer, "SwitchAccountLabelItem"), DevComponents.DotNetBar.BaseItem))
         AnswerMessage("Yes")
         ExplorerTry.WaitForForm("LoginForm")
@@ -606,8 +613,9 @@ Public Module CurrentUserTry
 
     ''' <summary>Clicks the item of the user's menu (the user's name at the top of the main window).</summary>
     Private Sub ClickItem(explorer As Windows.Forms.Form, name As String)
-        UserInput.Press(Member(Of DevComponents.DotNetBar.BaseItem)(explorer, "ButtonUserBasicSettings"))
-        Threading.Thread.Sleep(1000)
+        Dim menu = Member(Of DevComponents.DotNetBar.BaseItem)(explorer, "ButtonUserBasicSettings")
+        UserInput.Press(menu)
+        DocumentJobsTry.WaitUntil(Function() OnUi(explorer, Function() menu.Expanded))
         UserInput.Press(Member(Of DevComponents.DotNetBar.BaseItem)(explorer, name))
     End Sub
 

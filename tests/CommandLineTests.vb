@@ -55,9 +55,13 @@ End Class
 Public Module DnoStartTry
     Public Sub Run(explorer As System.Windows.Forms.Form)
         Dim tree = CType(ExplorerTry.Member(explorer, "OUTree"), DevComponents.AdvTree.AdvTree)
-        Dim grid As Object = ExplorerTry.Member(explorer, "OUTreeExplorer")
-        Console.WriteLine("located: " & ExplorerTry.OnUi(explorer, Function() tree.SelectedNode.Text & " / " &
-            String.Join(", ", CType(grid.SelectedItemsToNodes(), IEnumerable(Of GartaNia.Fundamentals.Model.Nodes.NodeBase)).Select(Function(n) n.Name))))
+        ' The client locates the link's document once its main window shows: the node and the row it selects are waited for.
+        Dim located = Function() ExplorerTry.OnUi(explorer, Function()
+                                                                 Dim grid As Object = ExplorerTry.Member(explorer, "OUTreeExplorer")
+                                                                 If tree.SelectedNode Is Nothing OrElse grid Is Nothing Then Return "(nothing)"
+                                                                 Return tree.SelectedNode.Text & " / " & String.Join(", ", CType(grid.SelectedItemsToNodes(), IEnumerable(Of GartaNia.Fundamentals.Model.Nodes.NodeBase)).Select(Function(n) n.Name))
+                                                             End Function)
+        Console.WriteLine("located: " & DocumentJobsTry.WaitForText(located, "2026-0002 Annual accounts / Balance sheet", 60))
         Dim boxes = System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
         Console.WriteLine("messages: " & If(boxes.Count = 0, "none", String.Join(" | ", boxes.Select(Function(b) ExplorerTry.Texts(b)))))
     End Sub
@@ -83,11 +87,15 @@ Public Module SendToStartTry
             Dim bounds = ExplorerTry.OnUi(tree, Function() node.Bounds)
             UserInput.ClickAt(tree, New Drawing.Point(bounds.X + 5, bounds.Y + bounds.Height \ 2))
             UserInput.Keys("Right")
-            Threading.Thread.Sleep(1000)
+            ' The node selected and opened (one without children stays closed): its children are read next.
+            DocumentJobsTry.WaitUntil(Function() ExplorerTry.OnUi(tree, Function() tree.SelectedNode Is node AndAlso (node.IsExpanded OrElse node.Nodes.Count = 0)))
             nodes = node.Nodes
         Next
         UserInput.Press(CType(ExplorerTry.Member(picker, "OKButton"), System.Windows.Forms.Control))
-        UserInput.Press(CType(ExplorerTry.Member(wizard, "_ImportButton"), System.Windows.Forms.Control))
+        DocumentJobsTry.WaitClosed(picker)
+        Dim import = CType(ExplorerTry.Member(wizard, "_ImportButton"), System.Windows.Forms.Control)
+        DocumentJobsTry.WaitUntil(Function() ExplorerTry.OnUi(wizard, Function() import.Enabled))
+        UserInput.Press(import)
         Dim stopAt = DateTime.Now.AddSeconds(30)
         While Not wizard.IsDisposed AndAlso DateTime.Now < stopAt
             Threading.Thread.Sleep(500)

@@ -22,7 +22,8 @@ Public Class DocumentJobsTests
             File.WriteAllText(Data, File.ReadAllText(Data).Replace("account=""demo"" domain="""" homeDirectory=""/tmp/gartania-demo""", $"account=""demo"" domain="""" homeDirectory=""{Path.Combine(Path.GetTempPath(), "DocumentJobs" & port)}"""))
             Dim server = ServerStandIn.Start(port, Data, ServerStandIn.LogTo("DocumentJobsTests.server.log"))
             Try
-                Output = ExplorerTry.RunInOwnProcess(port, "DocumentJobs")
+                ' The jobs in two clients one after the other, each well within a client run's time limit.
+                Output = ExplorerTry.RunInOwnProcess(port, "DocumentJobs") & ExplorerTry.RunInOwnProcess(port, "DocumentJobsVersions")
                 Again = ExplorerTry.RunInOwnProcess(port, "DocumentJobsAgain")
             Finally
                 If Not server.HasExited Then server.Kill()
@@ -138,22 +139,31 @@ Public Module DocumentJobsTry
 
     Private ReadOnly Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
 
+    ''' <summary>The first part of the jobs: files, folders, properties and documents made (DocumentJobsVersionsTry runs the rest in a client of its own).</summary>
     Public Sub Run(explorer As Form)
-        Dim jobs As New List(Of KeyValuePair(Of String, Action(Of Form))) From {
+        RunJobs(explorer, New List(Of KeyValuePair(Of String, Action(Of Form))) From {
             New KeyValuePair(Of String, Action(Of Form))("EmptyFileName", AddressOf EmptyFileName),
             New KeyValuePair(Of String, Action(Of Form))("CreateFile", AddressOf CreateFile),
             New KeyValuePair(Of String, Action(Of Form))("CreateFolder", AddressOf CreateFolder),
             New KeyValuePair(Of String, Action(Of Form))("ShowProperties", AddressOf ShowProperties),
             New KeyValuePair(Of String, Action(Of Form))("ImportDocument", AddressOf ImportDocument),
             New KeyValuePair(Of String, Action(Of Form))("EditProperties", AddressOf EditProperties),
-            New KeyValuePair(Of String, Action(Of Form))("CreateRegistration", AddressOf CreateRegistration),
+            New KeyValuePair(Of String, Action(Of Form))("CreateRegistration", AddressOf CreateRegistration)})
+    End Sub
+
+    ''' <summary>The second part: the imported document opened, checked out and in, its versions, the undo check-out, another user's check-out and a delete.</summary>
+    Public Sub RunVersions(explorer As Form)
+        RunJobs(explorer, New List(Of KeyValuePair(Of String, Action(Of Form))) From {
             New KeyValuePair(Of String, Action(Of Form))("OpenDocument", AddressOf OpenDocument),
             New KeyValuePair(Of String, Action(Of Form))("CheckOutDocument", AddressOf CheckOutDocument),
             New KeyValuePair(Of String, Action(Of Form))("CheckInDocument", AddressOf CheckInDocument),
             New KeyValuePair(Of String, Action(Of Form))("VersionHistory", AddressOf VersionHistory),
             New KeyValuePair(Of String, Action(Of Form))("UndoCheckOut", AddressOf UndoCheckOut),
             New KeyValuePair(Of String, Action(Of Form))("CheckInOfAnotherUsersDocument", AddressOf CheckInOfAnotherUsersDocument),
-            New KeyValuePair(Of String, Action(Of Form))("DeleteDocument", AddressOf DeleteDocument)}
+            New KeyValuePair(Of String, Action(Of Form))("DeleteDocument", AddressOf DeleteDocument)})
+    End Sub
+
+    Private Sub RunJobs(explorer As Form, jobs As List(Of KeyValuePair(Of String, Action(Of Form))))
         For Each job In jobs
             Try
                 job.Value.Invoke(explorer)
@@ -181,7 +191,7 @@ Public Module DocumentJobsTry
         Dim design = OpenNewFileForm(explorer)
         Dim host = OnUi(design, Function() design.FindForm())
         UserInput.Press(SaveButton(design))
-        Threading.Thread.Sleep(1000)
+        WaitUntil(Function() OnUi(design, Function() CType(Member(design, "DocumentBaseErrorProvider"), ErrorProvider).GetError(CType(Member(design, "_TitleBox"), Control))) <> "")
         Console.WriteLine("empty file name: {0}, form open: {1}, icon inside: {2}", OnUi(design, Function() CType(Member(design, "DocumentBaseErrorProvider"), ErrorProvider).GetError(CType(Member(design, "_TitleBox"), Control))), OnUi(host, Function() host.Visible),
                           OnUi(host, Function() ErrorIconsInside(host)))
         UserInput.Keys("Escape")
@@ -272,6 +282,7 @@ Public Module DocumentJobsTry
                                                 Dim item As Object = Member(explorer, "OUItem")
                                                 Return item IsNot Nothing AndAlso CStr(item.ItemName) = name
                                             End Function))
+        ' The ribbon's items then follow the row; nothing tells that they have: a user's moment.
         Threading.Thread.Sleep(500)
     End Sub
 
@@ -403,14 +414,15 @@ Public Module DocumentJobsTry
             ' The ribbon follows a new selection a moment later: a user waits for the button.
             WaitUntil(Function() OnUi(explorer, Function() item.Enabled), 10)
             UserInput.Press(item)
-            Threading.Thread.Sleep(500)
+            ' A button that opens a menu: its menu shows before an item of it is clicked.
+            If name <> itemNames.Last() Then WaitUntil(Function() OnUi(explorer, Function() CType(item, DevComponents.DotNetBar.PopupItem).Expanded), 10)
         Next
     End Sub
 
     ''' <summary>Clicks the button of that text in the window (a message box's Yes, OK ...).</summary>
     Public Sub Answer(box As Form, text As String)
         UserInput.Press(OnUi(box, Function() AdministrationTry.AllControls(box).OfType(Of Button)().First(Function(b) b.Text.Replace("&", "") = text)))
-        Threading.Thread.Sleep(500)
+        WaitClosed(box)
     End Sub
 
     Public Function Tree(explorer As Form) As DevComponents.AdvTree.AdvTree
@@ -431,17 +443,16 @@ Public Module DocumentJobsTry
                                       found.EnsureVisible()
                                       Return found
                                   End Function)
-        ' While the client works (after a check-in ...), the tree is disabled: a user waits for it.
-        WaitUntil(Function() OnUi(explorer, Function() Tree(explorer).Enabled))
+        ' While the client works (after a check-in, as it starts ...), the tree is disabled: a user waits for it.
+        WaitUntil(Function() OnUi(explorer, Function() Tree(explorer).Enabled), 120)
         If OnUi(explorer, Function() Tree(explorer).SelectedNode Is node) AndAlso path.Length > 1 Then
             ' A node clicked again is not selected anew (its lists are not read again): its parent first.
             UserInput.ClickAt(Tree(explorer), OnUi(explorer, Function() Center(node.Parent.Bounds)))
             WaitUntil(Function() OnUi(explorer, Function() Tree(explorer).SelectedNode Is node.Parent))
-            Threading.Thread.Sleep(500)
         End If
         UserInput.ClickAt(Tree(explorer), OnUi(explorer, Function() Center(node.Bounds)))
-        WaitUntil(Function() OnUi(explorer, Function() Tree(explorer).SelectedNode Is node))
-        Threading.Thread.Sleep(1000)
+        ' The node's lists and the ribbon are read when it is selected, on the window's thread: the selection is asked there.
+        WaitUntil(Function() OnUi(explorer, Function() Tree(explorer).SelectedNode Is node AndAlso Tree(explorer).Enabled))
         Return node
     End Function
 
@@ -536,13 +547,20 @@ Public Module DocumentJobsTry
         For Each form In Application.OpenForms.Cast(Of Form)().ToList().Where(Function(f) f IsNot explorer AndAlso f.Visible AndAlso f.Modal)
             Try
                 form.BeginInvoke(New MethodInvoker(Sub() form.DialogResult = DialogResult.Cancel))
+                WaitClosed(form, 10)
             Catch
             End Try
         Next
-        Threading.Thread.Sleep(500)
     End Sub
 
 #End Region
+End Module
+
+''' <summary>The document jobs' second part (DocumentJobsTry.RunVersions), in a client of its own.</summary>
+Public Module DocumentJobsVersionsTry
+    Public Sub Run(explorer As Form)
+        DocumentJobsTry.RunVersions(explorer)
+    End Sub
 End Module
 
 ''' <summary>After a new log-in: what the first run made, as the tree and grid show it.</summary>

@@ -98,13 +98,19 @@ Public Module ExplorerTry
         Return If(output = "", RunOnce(port, job, clientArguments), output)
     End Function
 
+    ''' <summary>A client run's time limit: the longest run (a part of the document jobs, some 240 seconds with client, screen and stand-in on one busy core) stays well inside it on a machine twice as slow.</summary>
+    Private Const RunLimitSeconds As Integer = 600
+
     Private Function RunOnce(port As Integer, job As String, clientArguments As String()) As String
         Dim info As New ProcessStartInfo("mono", $"""{GetType(ExplorerTry).Assembly.Location}"" {job} {port}" & String.Concat(clientArguments.Select(Function(a) $" ""{a}"""))) With {
             .UseShellExecute = False, .RedirectStandardOutput = True, .WorkingDirectory = Path.GetDirectoryName(GetType(ExplorerTry).Assembly.Location)}
         info.EnvironmentVariables("MONO_IOMAP") = "all"
         Using child = Process.Start(info)
             Dim output = child.StandardOutput.ReadToEndAsync()
-            If Not child.WaitForExit(300000) Then child.Kill()
+            If Not child.WaitForExit(RunLimitSeconds * 1000) Then
+                child.Kill()
+                Return output.Result & $"(the run was ended by its {RunLimitSeconds}-second limit)" & vbLf
+            End If
             Return output.Result
         End Using
     End Function
