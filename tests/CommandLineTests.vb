@@ -87,8 +87,8 @@ Public Module SendToStartTry
             Dim bounds = ExplorerTry.OnUi(tree, Function() node.Bounds)
             UserInput.ClickAt(tree, New Drawing.Point(bounds.X + 5, bounds.Y + bounds.Height \ 2))
             UserInput.Keys("Right")
-            ' The node selected and opened (one without children stays closed): its children are read next.
-            DocumentJobsTry.WaitUntil(Function() ExplorerTry.OnUi(tree, Function() tree.SelectedNode Is node AndAlso (node.IsExpanded OrElse node.Nodes.Count = 0)))
+            ' The node opened (one without children stays closed; Right on an open one goes on to its first child): its children are read next.
+            DocumentJobsTry.WaitUntil(Function() ExplorerTry.OnUi(tree, Function() node.IsExpanded OrElse node.Nodes.Count = 0))
             nodes = node.Nodes
         Next
         UserInput.Press(CType(ExplorerTry.Member(picker, "OKButton"), System.Windows.Forms.Control))
