@@ -55,7 +55,7 @@ End Class
 Public Module DnoStartTry
     Public Sub Run(explorer As System.Windows.Forms.Form)
         Dim tree = CType(ExplorerTry.Member(explorer, "OUTree"), DevComponents.AdvTree.AdvTree)
-        ' The client locates the link's document once its main window shows: the node and the row it selects are waited for.
+        ' The node and the row the client selects for the link as its main window opens: waited for, not read at a fixed moment.
         Dim located = Function() ExplorerTry.OnUi(explorer, Function()
                                                                  Dim grid As Object = ExplorerTry.Member(explorer, "OUTreeExplorer")
                                                                  If tree.SelectedNode Is Nothing OrElse grid Is Nothing Then Return "(nothing)"
