@@ -414,8 +414,13 @@ Public Module DocumentJobsTry
             ' The ribbon follows a new selection a moment later: a user waits for the button.
             WaitUntil(Function() OnUi(explorer, Function() item.Enabled), 10)
             UserInput.Press(item)
-            ' A button that opens a menu: its menu shows before an item of it is clicked.
-            If name <> itemNames.Last() Then WaitUntil(Function() OnUi(explorer, Function() CType(item, DevComponents.DotNetBar.PopupItem).Expanded), 10)
+            ' A button that opens a menu: its menu shows before an item of it is clicked. After the last press the
+            ' callers (other tests' too) read different things, some without waiting: a user's moment there.
+            If name <> itemNames.Last() Then
+                WaitUntil(Function() OnUi(explorer, Function() CType(item, DevComponents.DotNetBar.PopupItem).Expanded), 10)
+            Else
+                Threading.Thread.Sleep(500)
+            End If
         Next
     End Sub
 
