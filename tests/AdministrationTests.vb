@@ -628,8 +628,9 @@ Public Module CurrentUserTry
         UserInput.TypeInto(OnUi(emails, Function() row.Controls.OfType(Of Windows.Forms.TextBox)().First()), "demo@example.org")
         UserInput.Press(OnUi(emails, Function() row.Controls.OfType(Of Windows.Forms.RadioButton)().First()))
         UserInput.Press(Member(Of DevComponents.DotNetBar.ButtonItem)(emails, "SaveButtonItem"))
-        Settle(explorer)
-        Console.WriteLine("basic settings after e-mail: " & OnUi(explorer, Function() Member(Of Windows.Forms.Control)(basic, "UserNameLabel").Text & " " & Member(Of Windows.Forms.Control)(basic, "UserEmailLabel").Text))
+        ' The form closes once saved (the main window takes clicks again), then the basic settings show the address.
+        DocumentJobsTry.WaitClosed(emails)
+        Console.WriteLine("basic settings after e-mail: " & DocumentJobsTry.WaitForText(Function() OnUi(explorer, Function() Member(Of Windows.Forms.Control)(basic, "UserNameLabel").Text & " " & Member(Of Windows.Forms.Control)(basic, "UserEmailLabel").Text), "demo@example.org"))
 
         ClickItem(explorer, "ChangeCurrrentUserImageLabelItem")
         Dim pictureForm = ExplorerTry.WaitForForm("EditCurrentUserPictureForm")
@@ -642,7 +643,8 @@ Public Module CurrentUserTry
                               CType(editor.GetType().GetField("_PictureBox", Flags).GetValue(editor), Windows.Forms.PictureBox).Image = shown
                           End Sub)
         ClickButton(pictureForm, "@General_Save")
-        Settle(explorer)
+        DocumentJobsTry.WaitClosed(pictureForm)
+        DocumentJobsTry.WaitUntil(Function() OnUi(explorer, Function() Member(Of Drawing.Bitmap)(basic, "ThumbImage_72x72")) IsNot Nothing)
         Dim thumb = OnUi(explorer, Function() Member(Of Drawing.Bitmap)(basic, "ThumbImage_72x72"))
         Console.WriteLine("basic settings picture after save: " & If(thumb Is Nothing, "none", $"{thumb.Width}x{thumb.Height} of the saved picture"))
 
@@ -650,7 +652,7 @@ Public Module CurrentUserTry
         Dim home = ExplorerTry.WaitForForm("EditCurrentUserHDForm")
         UserInput.TypeInto(Member(Of Windows.Forms.Control)(home, "NewHDTextBox"), "/tmp/demo-home")
         UserInput.Press(Member(Of DevComponents.DotNetBar.ButtonItem)(home, "SaveButtonItem"))
-        Settle(explorer)
+        DocumentJobsTry.WaitUntil(Function() Not OnUi(explorer, Function() home.Visible))
         Console.WriteLine("home directory form closed: " & Not OnUi(explorer, Function() home.Visible))
     End Sub
 End Module
