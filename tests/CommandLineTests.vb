@@ -76,7 +76,8 @@ Public Module DnoStartTry
                                                                  Dim grid As Object = If(dailyMail IsNot Nothing AndAlso dailyMail.Visible, dailyMail, ExplorerTry.Member(explorer, "OUTreeExplorer"))
                                                                  Return If(grid Is Nothing, "", String.Join(", ", CType(grid.SelectedItemsToNodes(), IEnumerable(Of GartaNia.Fundamentals.Model.Nodes.NodeBase)).Select(Function(n) n.Name)))
                                                              End Function)
-        DocumentJobsTry.WaitUntil(Function() selected() <> "")
+        ' The node and the rows the client selects for the link as its main window opens: waited for, not read at a fixed moment.
+        DocumentJobsTry.WaitUntil(Function() selected() <> "" AndAlso ExplorerTry.OnUi(explorer, Function() tree.SelectedNode IsNot Nothing), 60)
         Console.WriteLine("located: " & ExplorerTry.OnUi(explorer, Function() tree.SelectedNode?.Text) & " / " & selected())
         Dim boxes = System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form)().Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
         Console.WriteLine("messages: " & If(boxes.Count = 0, "none", String.Join(" | ", boxes.Select(Function(b) ExplorerTry.Texts(b)))))
@@ -103,11 +104,15 @@ Public Module SendToStartTry
             Dim bounds = ExplorerTry.OnUi(tree, Function() node.Bounds)
             UserInput.ClickAt(tree, New Drawing.Point(bounds.X + 5, bounds.Y + bounds.Height \ 2))
             UserInput.Keys("Right")
-            Threading.Thread.Sleep(1000)
+            ' The node opened (one without children stays closed; Right on an open one goes on to its first child): its children are read next.
+            DocumentJobsTry.WaitUntil(Function() ExplorerTry.OnUi(tree, Function() node.IsExpanded OrElse node.Nodes.Count = 0))
             nodes = node.Nodes
         Next
         UserInput.Press(CType(ExplorerTry.Member(picker, "OKButton"), System.Windows.Forms.Control))
-        UserInput.Press(CType(ExplorerTry.Member(wizard, "_ImportButton"), System.Windows.Forms.Control))
+        DocumentJobsTry.WaitClosed(picker)
+        Dim import = CType(ExplorerTry.Member(wizard, "_ImportButton"), System.Windows.Forms.Control)
+        DocumentJobsTry.WaitUntil(Function() ExplorerTry.OnUi(wizard, Function() import.Enabled))
+        UserInput.Press(import)
         Dim stopAt = DateTime.Now.AddSeconds(30)
         While Not wizard.IsDisposed AndAlso DateTime.Now < stopAt
             Threading.Thread.Sleep(500)
