@@ -187,7 +187,7 @@ Public NotInheritable Class UserInput
     ''' Waits (up to a minute a round) until the program's UI thread has handled the input xdotool sent:
     ''' calls queued in turn on its front window have run, each after what the thread had read before it
     ''' (a moment left to it first, to read its display's events). Where the process shows no window of
-    ''' its own, nothing can be read and a short pause stays.
+    ''' its own, or the caller is that thread, nothing can be read and a short pause stays.
     ''' </summary>
     Friend Shared Sub WaitForInputTaken()
         For round = 1 To 3
@@ -198,7 +198,8 @@ Public NotInheritable Class UserInput
             Catch ex As InvalidOperationException
                 Continue For ' the list changed while it was read: the next round reads it again
             End Try
-            If window Is Nothing Then
+            If window Is Nothing OrElse Not window.InvokeRequired Then
+                ' No window, or the caller is its UI thread (a test that pumps the form itself): nothing to wait on.
                 Threading.Thread.Sleep(300)
                 Return
             End If
