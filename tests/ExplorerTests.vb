@@ -58,7 +58,7 @@ Public Class ExplorerTests
             Assert.Contains("daily mail list: Offer from Nordic Print, Parking permit application", output)
             Assert.Contains("details: Offer from Nordic Print / Printing of the annual report, 500 copies", output)
             Assert.Contains("ribbon for Offer from Nordic Print: properties True, check out True", output)
-            Assert.Contains("moved: documents of 2026-0002 Annual accounts: Offer from Nordic Print, Balance sheet", output)
+            Assert.Contains("moved: documents of 2026-0002 Annual accounts: Balance sheet, Offer from Nordic Print", output)
             Assert.Matches("daily mail after the move: \S.* \(1\): Parking permit application\r?\n", output)
         Finally
             If Not server.HasExited Then server.Kill()
