@@ -60,6 +60,8 @@ Public Class ExplorerTests
             Assert.Contains("ribbon for Offer from Nordic Print: properties True, check out True", output)
             Assert.Contains("moved: documents of 2026-0002 Annual accounts: Offer from Nordic Print, Balance sheet", output)
             Assert.Matches("daily mail after the move: \S.* \(1\): Parking permit application\r?\n", output)
+            Assert.Contains("checked out: Parking permit application.docx = Application for two parking spaces in the yard from January.", output)
+            Assert.Contains("daily mail list after the check-out: Parking permit application" & vbLf, output.Replace(vbCr, ""))
         Finally
             If Not server.HasExited Then server.Kill()
         End Try
@@ -75,7 +77,8 @@ Public Module DailyMailTry
     Public Sub Run(explorer As Form)
         Dim steps As New List(Of KeyValuePair(Of String, Action(Of Form))) From {
             New KeyValuePair(Of String, Action(Of Form))("ShowDailyMail", AddressOf ShowDailyMail),
-            New KeyValuePair(Of String, Action(Of Form))("MoveIntoFile", AddressOf MoveIntoFile)}
+            New KeyValuePair(Of String, Action(Of Form))("MoveIntoFile", AddressOf MoveIntoFile),
+            New KeyValuePair(Of String, Action(Of Form))("CheckOut", AddressOf CheckOut)}
         For Each [step] In steps
             Try
                 [step].Value.Invoke(explorer)
@@ -97,6 +100,16 @@ Public Module DailyMailTry
         Dim checkOut = CType(Member(explorer, "CheckOutButtonItem"), DevComponents.DotNetBar.BaseItem)
         DocumentJobsTry.WaitUntil(Function() OnUi(explorer, Function() properties.Enabled AndAlso checkOut.Enabled), 10)
         Console.WriteLine("ribbon for Offer from Nordic Print: properties {0}, check out {1}", OnUi(explorer, Function() properties.Visible AndAlso properties.Enabled), OnUi(explorer, Function() checkOut.Visible AndAlso checkOut.Enabled))
+    End Sub
+
+    ''' <summary>In the daily mail list left by the move, a document's row clicked and Check out pressed: the copy it opens (its path and content, from the box Mono shows); the list after.</summary>
+    Private Sub CheckOut(explorer As Form)
+        Dim list = CType(Member(explorer, "DailyMailExplorer"), Control)
+        ClickItem(list, "Parking permit application")
+        DocumentJobsTry.Click(explorer, "CheckOutButtonItem")
+        Console.WriteLine("checked out: " & DocumentJobsTry.WaitForText(AddressOf DocumentJobsTry.OpenedFiles, "Parking permit application"))
+        DocumentJobsTry.WaitUntil(Function() Items(list).Count = 1, 10)
+        Console.WriteLine("daily mail list after the check-out: " & String.Join(", ", Items(list)))
     End Sub
 
     ''' <summary>

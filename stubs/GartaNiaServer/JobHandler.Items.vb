@@ -14,7 +14,8 @@ Partial Public Class JobHandler
             Case "GetOrganizationHierachyByParent"
                 Dim parentId As Integer = CInt(P_(p, "parentId"))
                 Dim parentType As Integer = CInt(P_(p, "parentType"))
-                Return ListAnswer(_Data.Nodes.Where(Function(n) IsChildOf(n, parentId, parentType)).Select(Function(n) HierarchyItem(n)).Where(Function(i) i IsNot Nothing).
+                ' Under the daily mail root, the daily mail's documents (as the daily mail explorer's level loads them).
+                Return ListAnswer(If(DailyMailTreeLevel(p), _Data.Nodes.Where(Function(n) IsChildOf(n, parentId, parentType))).Select(Function(n) HierarchyItem(n)).Where(Function(i) i IsNot Nothing).
                                   Concat(FormDataItems(parentId, parentType)).Concat(ShortcutAndRecycleBinItems(parentId, parentType, caller)))
             Case "GetOrganizationHierachyById"
                 ' One item of the grid, reloaded (e.g. a document after its check-in).
