@@ -204,6 +204,7 @@ namespace GartaNia.Workflow.ActivitiesV2
             {
                 Log(ex.Message);
                 Log(ex.StackTrace);
+                metadata.AddValidationError(ex.Message);
             }
         }
 
@@ -359,6 +360,7 @@ namespace GartaNia.Workflow.ActivitiesV2
             {
                 Log(ex.Message);
                 Log(ex.StackTrace);
+                throw;
             }
         }
     }
