@@ -18,6 +18,8 @@ namespace GartaNia.Workflow.ActivitiesV2
     public class ExecuteWebRequestActivity : GartaniaBaseActivity
     {
         Variable<int> currentIndex;
+        Variable<string> executedBranch;
+        Variable<string> responseMessage;
 
         CompletionCallback OnWaitServerActivityCompleted;
         CompletionCallback OnWaitLogActivityCompleted;
@@ -48,6 +50,8 @@ namespace GartaNia.Workflow.ActivitiesV2
             FailedActivities = new Collection<Activity>();
 
             currentIndex = new Variable<int>();
+            executedBranch = new Variable<string>();
+            responseMessage = new Variable<string>();
         }
 
         public override List<string> GetActivityTags()
@@ -78,16 +82,22 @@ namespace GartaNia.Workflow.ActivitiesV2
 
             base.CacheMetadata(metadata);
             metadata.AddImplementationVariable(currentIndex);
+            metadata.AddImplementationVariable(executedBranch);
+            metadata.AddImplementationVariable(responseMessage);
 
             Validate(metadata);
         }
 
         protected void TryExecuteOnServer(NativeActivityContext context, ActivityInstance instance)
         {
-            ActivityData.Url = ApplyLocalTags(ActivityData.Url, context);
-            ActivityData.Body = ApplyLocalTags(ActivityData.Body, context);
+            var url = ActivityData.Url;
+            var body = ActivityData.Body;
+            ActivityData.Url = ApplyLocalTags(url, context);
+            ActivityData.Body = ApplyLocalTags(body, context);
 
             string activityDataString = ActivitiesV1.ActivityData.Serialize(ActivityData);
+            ActivityData.Url = url;
+            ActivityData.Body = body;
             string result = String.Empty;
 
             if (SharedGartaNiaWebService.ExecuteAtomicActivity(InstanceId.ToString(), 0, activityDataString, ref result))
@@ -95,29 +105,33 @@ namespace GartaNia.Workflow.ActivitiesV2
                 ServerResult = result;
                 Log("InternalExecute result=" + result);
 
-                ResultData = ExecuteWebRequestResultData.Deserialize(ServerResult);
-                if (!ResultData.ExecutionFailed)
+                var resultData = ExecuteWebRequestResultData.Deserialize(result);
+                ResultData = resultData;
+                if (!resultData.ExecutionFailed)
                 {
-                    if (ResultData.Status == 200)
+                    if (resultData.Status == 200)
                     {
                         ExecutedBranchName = "Success";
+                        executedBranch.Set(context, "Success");
                         Activities = SuccessActivities;
 
                         CreateUpdateVariable(context, FormTag("serverErrorMessage"), "");
-                        CreateUpdateVariable(context, FormTag("statusCode"), ResultData.Status.ToString());
-                        CreateUpdateVariable(context, FormTag("response"), ResultData.Message);
+                        CreateUpdateVariable(context, FormTag("statusCode"), resultData.Status.ToString());
+                        CreateUpdateVariable(context, FormTag("response"), resultData.Message);
                         CreateUpdateVariable(context, FormTag("parsingErrorMessage"), "");
 
+                        responseMessage.Set(context, resultData.Message);
                         ParseResponse(context);
                     }
                     else
                     {
                         ExecutedBranchName = "Failed";
+                        executedBranch.Set(context, "Failed");
                         Activities = FailedActivities;
 
-                        CreateUpdateVariable(context, FormTag("serverErrorMessage"), ResultData.Message);
-                        CreateUpdateVariable(context, FormTag("statusCode"), ResultData.Status.ToString());
-                        CreateUpdateVariable(context, FormTag("response"), ResultData.ExceptionMessage);
+                        CreateUpdateVariable(context, FormTag("serverErrorMessage"), resultData.Message);
+                        CreateUpdateVariable(context, FormTag("statusCode"), resultData.Status.ToString());
+                        CreateUpdateVariable(context, FormTag("response"), resultData.ExceptionMessage);
                     }
 
                     if (OnChildActivityCompleted == null)
@@ -126,18 +140,18 @@ namespace GartaNia.Workflow.ActivitiesV2
                     }
 
                     WriteActivityLog(context, instance);
-                    TrackCustomRecord(context, ExecutedBranchName, "Executing");
+                    TrackCustomRecord(context, executedBranch.Get(context), "Executing");
 
                     ExecuteChildActivities(context, instance);
                 }
                 else
                 {
                     Log("Failed to execute WebRequest");
-                    Log(ResultData.ExceptionMessage);
+                    Log(resultData.ExceptionMessage);
 
                     var logentry = new WorkflowActivityLogEntryDefinition();
                     logentry.TrackingLevel = (TableId)this.TableId;
-                    logentry.Text = "Error executing web request: " + ResultData.ExceptionMessage;
+                    logentry.Text = "Error executing web request: " + resultData.ExceptionMessage;
                     var logEntries = ActivityData.ActivityLogEntries.ToList();
                     logEntries.Add(logentry);
                     ActivityData.ActivityLogEntries = logEntries.ToArray();
@@ -177,7 +191,7 @@ namespace GartaNia.Workflow.ActivitiesV2
                     {
                         string[] fieldNames = keyPair.Value.Split('.');
 
-                        var input = ResultData.Message;
+                        var input = responseMessage.Get(context);
                         var resultField = (object)String.Empty;
                         foreach (string fieldname in fieldNames)
                         {
@@ -208,7 +222,7 @@ namespace GartaNia.Workflow.ActivitiesV2
                     {
                         var doc = new XmlDocument();
                         doc.XmlResolver = null;
-                        doc.LoadXml(ResultData.Message);
+                        doc.LoadXml(responseMessage.Get(context));
                         object resultField = String.Empty;
 
                         XmlNode selectedNode = doc.DocumentElement.SelectSingleNode(keyPair.Value);
@@ -254,14 +268,16 @@ namespace GartaNia.Workflow.ActivitiesV2
         void ExecuteChildActivities(NativeActivityContext context, ActivityInstance instance)
         {
             var stage = currentIndex.Get(context);
+            var branchName = executedBranch.Get(context);
+            var activities = branchName == "Success" ? SuccessActivities : FailedActivities;
 
-            if (stage == Activities.Count)
+            if (stage == activities.Count)
             {
-                TrackCustomRecord(context, ExecutedBranchName, "Closed");
+                TrackCustomRecord(context, branchName, "Closed");
                 return;
             }
 
-            Activity activityToExecute = Activities[stage];
+            Activity activityToExecute = activities[stage];
             context.ScheduleActivity(activityToExecute, OnChildActivityCompleted);
 
             currentIndex.Set(context, ++stage);
