@@ -84,7 +84,7 @@ namespace GartaNia.Workflow.ActivitiesV2
             Log("ApplyLocalTags");
             var mailSubject = text;
             mailSubject = mailSubject.Replace("[workflowStarter]", UserId.ToString());
-            mailSubject = mailSubject.Replace("[UserName]", TableId.ToString());
+            mailSubject = mailSubject.Replace("[UserName]", UserName);
             mailSubject = mailSubject.Replace("[baseObjectIdentifier]", RecordId.ToString());
             // Stored variables fill "[name]" tags after the fixed tags are replaced. A variable
             // with a null value leaves its tag in the text. InternalProperties must be set before
