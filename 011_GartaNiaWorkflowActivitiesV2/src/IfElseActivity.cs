@@ -69,6 +69,7 @@ namespace GartaNia.Workflow.ActivitiesV2
             {
                 Log(ex.Message);
                 Log(ex.StackTrace);
+                throw;
             }
         }
 
@@ -84,6 +85,14 @@ namespace GartaNia.Workflow.ActivitiesV2
             try
             {
                 int index = 0;
+                if (vbEvaluatorList.Count == 0)
+                {
+                    if (Branches.Count > 0 && string.IsNullOrEmpty(((IfElseBranchActivity)Branches[Branches.Count - 1]).Condition))
+                    {
+                        context.ScheduleActivity(Branches[Branches.Count - 1]);
+                    }
+                    return;
+                }
                 currentIndex.Set(context, index);
                 onEvaluatorFinished = new CompletionCallback<bool>(OnEvaluatorFinished);
                 context.ScheduleActivity(vbEvaluatorList[index], onEvaluatorFinished);
@@ -92,6 +101,7 @@ namespace GartaNia.Workflow.ActivitiesV2
             {
                 Log(ex.Message);
                 Log(ex.StackTrace);
+                throw;
             }
         }
 
