@@ -6,6 +6,8 @@ namespace GartaNia.Workflow.ActivitiesV2
 {
     public class LogEventActivity : SimpleActivity<LogEventActivityData>
     {
+        private string textMessageTemplate;
+
         protected override void Validate(NativeActivityMetadata metadata)
         {
             if (this.ActivityData == null || String.IsNullOrEmpty(this.ActivityData.TextMessage))
@@ -18,7 +20,12 @@ namespace GartaNia.Workflow.ActivitiesV2
         {
             base.BeforeInternalExecute(context);
 
-            ActivityData.TextMessage = ApplyLocalTags(ActivityData.TextMessage, context);
+            if (textMessageTemplate == null)
+            {
+                textMessageTemplate = ActivityData.TextMessage;
+            }
+
+            ActivityData.TextMessage = ApplyLocalTags(textMessageTemplate, context);
         }
 
         protected override void CacheMetadata(NativeActivityMetadata metadata)
