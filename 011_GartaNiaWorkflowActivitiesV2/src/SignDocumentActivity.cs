@@ -37,6 +37,7 @@ namespace GartaNia.Workflow.ActivitiesV2
         // working properties
         //================================================
         private Variable<int> currentIndex;
+        private Variable<bool> failedSelected;
         /// <summary>
         /// Callbacks are built once and reused for every retry or child step.
         /// </summary>
@@ -70,6 +71,7 @@ namespace GartaNia.Workflow.ActivitiesV2
             SuccessActivities = new Collection<Activity>();
             FailedActivities = new Collection<Activity>();
             currentIndex = new Variable<int>();
+            failedSelected = new Variable<bool>();
         }
 
         /// <summary>
@@ -88,6 +90,7 @@ namespace GartaNia.Workflow.ActivitiesV2
             metadata.AddImplementationChild(WaitActivity);
             base.CacheMetadata(metadata);
             metadata.AddImplementationVariable(currentIndex);
+            metadata.AddImplementationVariable(failedSelected);
         }
 
         #endregion
@@ -178,12 +181,14 @@ namespace GartaNia.Workflow.ActivitiesV2
                 {
                     //Success
                     this.Activities = this.SuccessActivities;
+                    this.failedSelected.Set(context, false);
                     CreateUpdateVariable(context, FormTag("errorMessage"), "");
                 }
                 else
                 {
                     //Failed
                     this.Activities = this.FailedActivities;
+                    this.failedSelected.Set(context, true);
                     CreateUpdateVariable(context, FormTag("errorMessage"), ServerResult);
                 }
                 if (OnChildActivityCompleted == null)
@@ -213,13 +218,14 @@ namespace GartaNia.Workflow.ActivitiesV2
         private void ExecuteChildActivities(NativeActivityContext context, ActivityInstance instance)
         {
             int index = this.currentIndex.Get(context);
+            Collection<Activity> activities = this.failedSelected.Get(context) ? this.FailedActivities : this.SuccessActivities;
 
-            if (index == this.Activities.Count)
+            if (index == activities.Count)
             {
                 return;
             }
 
-            Activity current = this.Activities[index];
+            Activity current = activities[index];
             context.ScheduleActivity(current, OnChildActivityCompleted);
             // The index is stored after scheduling; the callback reads it to pick the next child.
             this.currentIndex.Set(context, ++index);
