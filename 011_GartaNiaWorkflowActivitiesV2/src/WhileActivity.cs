@@ -26,6 +26,7 @@ namespace GartaNia.Workflow.ActivitiesV2
 
         private Collection<Variable> variables;
         private Variable<int> currentIndex;
+        private Variable<int> loopCountVariable;
         private CompletionCallback onChildComplete;
 
         private Delay DelayActivity { get; set; }
@@ -37,14 +38,9 @@ namespace GartaNia.Workflow.ActivitiesV2
         public string RuleDesign { get; set; }
 
         /// <summary>
-        /// Built only when the workflow has variables; otherwise it stays null.
+        /// Built in CacheMetadata from the Condition.
         /// </summary>
         private VisualBasicValue<bool> vbEvaluator;
-
-        /// <summary>
-        /// Not kept in the workflow environment, so the count does not survive persistence.
-        /// </summary>
-        int LoopCount { get; set; }
 
         public Collection<Activity> Activities { get; set; }
 
@@ -58,6 +54,7 @@ namespace GartaNia.Workflow.ActivitiesV2
             this.Activities = new Collection<Activity>();
             variables = new Collection<Variable>();
             currentIndex = new Variable<int>();
+            loopCountVariable = new Variable<int>();
 
             VisualBasicSettings settings = new VisualBasicSettings();
             settings.ImportReferences.Add(new VisualBasicImportReference()
@@ -95,17 +92,15 @@ namespace GartaNia.Workflow.ActivitiesV2
                 metadata.AddImplementationVariable(helperVariable);
 
                 metadata.AddImplementationVariable(currentIndex);
+                metadata.AddImplementationVariable(loopCountVariable);
 
                 // Fields are loaded before the evaluator is created, so the workflow variables are
                 // known when it is built.
                 LoadFields(metadata);
 
                 Log("While condition=" + Condition);
-                if (WorkflowVariables.Count > 0)
-                {
-                    vbEvaluator = new VisualBasicValue<bool>(Condition);
-                    metadata.AddImplementationChild(vbEvaluator);
-                }
+                vbEvaluator = new VisualBasicValue<bool>(Condition);
+                metadata.AddImplementationChild(vbEvaluator);
 
                 base.CacheMetadata(metadata);
             }
@@ -167,7 +162,7 @@ namespace GartaNia.Workflow.ActivitiesV2
 
                     // Incremented after the next evaluation has been scheduled, but before it
                     // runs, so the check in OnEvaluatorFinished already sees the new count.
-                    LoopCount++;
+                    loopCountVariable.Set(context, loopCountVariable.Get(context) + 1);
                     return;
                 }
 
@@ -205,7 +200,7 @@ namespace GartaNia.Workflow.ActivitiesV2
             Log("result=" + result.ToString());
             if (result)
             {
-                if (LoopCount < MaxLoopCount)
+                if (loopCountVariable.Get(context) < MaxLoopCount)
                 { 
                     InternalExecuteActivities(context, null);
                 }
