@@ -533,6 +533,7 @@ namespace GartaNia.Workflow.WPFDesigner
             {
                 Workflow.LatestVersion.WorkflowVersionProperties.Add(form.Property);
                 ButtonSave.IsEnabled = true;
+                WorkflowChanged = true;
             }
         }
 
@@ -542,6 +543,7 @@ namespace GartaNia.Workflow.WPFDesigner
             if (form.ShowDialog() == System.Windows.Forms.DialogResult.OK)
             {
                 ButtonSave.IsEnabled = true;
+                WorkflowChanged = true;
             }
 
         }
@@ -564,6 +566,7 @@ namespace GartaNia.Workflow.WPFDesigner
                     DeletedProperties.Add(SelectedProperty);
                     Workflow.LatestVersion.WorkflowVersionProperties.Remove(SelectedProperty);
                     ButtonSave.IsEnabled = true;
+                    WorkflowChanged = true;
                 }
                 
             }
