@@ -35,6 +35,7 @@ namespace GartaNia.Workflow.WPFDesigner.Designers
             {
                 // Condition holds the condition the dialog generates. RuleDesign holds only the
                 // editor layout.
+                Activity.DisplayName = IfActivity.ActivityName;
                 Activity.Condition = IfActivity.Condition;
                 Activity.RuleDesign = IfActivity.ConditionEditor.ToXmlString();
                 Activity.MaxLoopCount = IfActivity.MaxLoopCount;
