@@ -242,20 +242,26 @@ namespace GartaNia.Workflow.WPFDesigner
    }
    if (Instance.TableId == TableId.Notification)
    {
-    // Unlike the branches above, notification and form loads are not checked for null before use.
+    // As in the branches above, a missing notification or form record leaves the fields empty.
     Notification task = Notification.LoadById(Provider, Instance.RecordId, false, false, false);
-    ObjectNameValueLabel.Content = task.Subject;
-    ObjectTypeValueLabel.Content = Label.GetLabel("@task_task");
-    ObjectNumberValueLabel.Content = "-";
-    ObjectIdValueLabel.Content = task.NotificationId;
+    if (task != null)
+    {
+     ObjectNameValueLabel.Content = task.Subject;
+     ObjectTypeValueLabel.Content = Label.GetLabel("@task_task");
+     ObjectNumberValueLabel.Content = "-";
+     ObjectIdValueLabel.Content = task.NotificationId;
+    }
    }
    if (Instance.TableId == TableId.FormData)
    {
     FormData form = FormData.LoadById(Provider, Instance.RecordId, false);
-    ObjectNameValueLabel.Content = form.Name;
-    ObjectTypeValueLabel.Content = Label.GetLabel("@general_form");
-    ObjectNumberValueLabel.Content = "-";
-    ObjectIdValueLabel.Content = form.FormDataId;
+    if (form != null)
+    {
+     ObjectNameValueLabel.Content = form.Name;
+     ObjectTypeValueLabel.Content = Label.GetLabel("@general_form");
+     ObjectNumberValueLabel.Content = "-";
+     ObjectIdValueLabel.Content = form.FormDataId;
+    }
    }
   }
 
@@ -340,13 +346,15 @@ namespace GartaNia.Workflow.WPFDesigner
 
   private void CopyObjectNumberButton_Click(object sender, RoutedEventArgs e)
   {
-   // Content is null when no object was found, so ToString would throw here.
+   // Content is null when no object was found; then nothing is copied.
+   if (ObjectNumberValueLabel.Content == null) return;
    System.Windows.Forms.Clipboard.SetText(ObjectNumberValueLabel.Content.ToString());
   }
 
 
   private void CopyObjectidButton_Click(object sender, RoutedEventArgs e)
   {
+   if (ObjectIdValueLabel.Content == null) return;
    System.Windows.Forms.Clipboard.SetText(ObjectIdValueLabel.Content.ToString());
   }
 
