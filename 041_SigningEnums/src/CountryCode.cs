@@ -748,7 +748,7 @@ namespace SigningEnums
         /// <summary>
         /// Sint Maarten (Dutch part)
         /// </summary>
-        SXM = -720,
+        SXM = 1721,
         /// <summary>
         /// Slovakia
         /// </summary>
