@@ -1131,7 +1131,7 @@ namespace SigningImages
                     break;
 
                 case 11:
-                    result = Properties.Resources.Signature_Date_Line_User_01_186x95;
+                    result = Properties.Resources.Signature_Date_Line_User_11_186x95;
                     break;
 
                 default:
