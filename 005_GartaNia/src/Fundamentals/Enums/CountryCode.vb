@@ -203,7 +203,7 @@ Namespace Fundamentals.Enums
         SYC = 248
         SLE = 232
         SGP = 65
-        SXM = -720
+        SXM = 1721
         SVK = 421
         SVN = 386
         SLB = 677
