@@ -187,6 +187,7 @@ namespace GartaNia.Workflow.ActivitiesV2
             {
                 Log(ex.Message);
                 Log(ex.StackTrace);
+                throw;
             }
         }
 
