@@ -293,6 +293,7 @@ namespace GartaNia.Workflow.ActivitiesV2
             {
                 Log("Wait Exception " + ex.Message);
                 Log("WaitException " + ex.StackTrace);
+                throw;
             }
         }
 
@@ -379,6 +380,7 @@ namespace GartaNia.Workflow.ActivitiesV2
             {
                 Log(ex.Message);
                 Log(ex.StackTrace);
+                throw;
             }
         }
 
