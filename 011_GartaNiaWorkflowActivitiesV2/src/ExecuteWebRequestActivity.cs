@@ -396,11 +396,16 @@ namespace GartaNia.Workflow.ActivitiesV2
         {
             try
             {
+                var logTexts = ActivityData.ActivityLogEntries.Select(x => x.Text).ToArray();
                 foreach (var logrecord in ActivityData.ActivityLogEntries)
                 {
                     logrecord.Text = ApplyLocalTags(logrecord.Text, context);
                 }
                 string activityDataString = ActivitiesV1.ActivityData.Serialize(ActivityData);
+                for (int i = 0; i < logTexts.Length; i++)
+                {
+                    ActivityData.ActivityLogEntries[i].Text = logTexts[i];
+                }
                 string result = String.Empty;
 
                 if (SharedGartaNiaWebService.StoreActivityLog(InstanceId.ToString(), 0, activityDataString, ref result))
