@@ -160,20 +160,25 @@ namespace GartaNia.Workflow.ActivitiesV2
         }
 
         /// <summary>
-        /// Log text tags are resolved in place before sending; event id 0 is passed instead of
-        /// EventId.
+        /// Log text tags are resolved for sending only, then the texts are put back; event id 0 is
+        /// passed instead of EventId.
         /// </summary>
         protected void WriteActivityLog(NativeActivityContext context, ActivityInstance instance)
         {
             try
             {
                 //Replace Tags in Log
+                var logTexts = ActivityData.ActivityLogEntries.Select(x => x.Text).ToArray();
                 foreach (var item in ActivityData.ActivityLogEntries)
                 {
                     item.Text = ApplyLocalTags(item.Text, context);
                 }
 
                 string data = GartaNia.Workflow.ActivitiesV1.ActivityData.Serialize(ActivityData);
+                for (int i = 0; i < logTexts.Length; i++)
+                {
+                    ActivityData.ActivityLogEntries[i].Text = logTexts[i];
+                }
                 string resultData = string.Empty;
                 if (SharedGartaNiaWebService.StoreActivityLog(InstanceId.ToString(), 0, data, ref resultData))
                 {
