@@ -73,7 +73,7 @@ namespace GartaNia.Workflow.ActivitiesV2
 
         /// <summary>
         /// Root metadata is copied from the enclosing GartaniaSequenceActivity, so this activity has
-        /// to sit inside one; any exception is logged and swallowed.
+        /// to sit inside one; any exception is logged and rethrown.
         /// </summary>
         protected override void CacheMetadata(NativeActivityMetadata metadata)
         {
@@ -108,6 +108,7 @@ namespace GartaNia.Workflow.ActivitiesV2
             {
                 Log(ex.Message);
                 Log(ex.StackTrace);
+                throw;
             }
         }
 
