@@ -23,6 +23,10 @@ namespace GartaNia.Workflow.ActivitiesV2
         /// </summary>
         private TerminateWorkflow TerminateActivity { get; set; }
 
+        private string taskSubjectTemplate;
+        private string taskBodyTemplate;
+        private List<string[]> notificationTemplates;
+
         public override List<string> GetActivityTags()
         {
             return new List<string>() { FormTag("approverId"), FormTag("approverName") };
@@ -51,18 +55,26 @@ namespace GartaNia.Workflow.ActivitiesV2
 
             try
             {
-                // Tags are resolved in place, so the task body and subject sent to the server hold
-                // the resolved values.
-                ActivityData.TaskBody = ApplyLocalTags(ActivityData.TaskBody, context);
-                ActivityData.TaskSubject = ApplyLocalTags(ActivityData.TaskSubject, context);
+                if (notificationTemplates == null)
+                {
+                    taskSubjectTemplate = ActivityData.TaskSubject;
+                    taskBodyTemplate = ActivityData.TaskBody;
+                    notificationTemplates = ActivityData.EmailNotificationList.Select(item => new[] { item.Subject, item.Body }).ToList();
+                }
+
+                // Tags are resolved from the texts kept before the first run, so the task body and
+                // subject sent to the server hold the resolved values.
+                ActivityData.TaskBody = ApplyLocalTags(taskBodyTemplate, context);
+                ActivityData.TaskSubject = ApplyLocalTags(taskSubjectTemplate, context);
                 ActivityData.TaskBody = ApplyLocalTags(ActivityData.TaskBody, context);
                 // Local publisher entries in the recipient list are resolved here, and likewise
                 // for each notification's recipients below.
                 ApplyLocalDataToPublisherList(ActivityData.TaskRecipients);
+                int index = 0;
                 foreach (var item in ActivityData.EmailNotificationList)
                 {
-                    item.Body = ApplyLocalTags(item.Body, context);
-                    item.Subject = ApplyLocalTags(item.Subject, context);
+                    item.Body = ApplyLocalTags(notificationTemplates[index][1], context);
+                    item.Subject = ApplyLocalTags(notificationTemplates[index++][0], context);
                     ApplyLocalDataToPublisherList(item.EmailRecipients);
                 }
             }
