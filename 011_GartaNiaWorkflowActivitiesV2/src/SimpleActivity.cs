@@ -20,6 +20,7 @@ namespace GartaNia.Workflow.ActivitiesV2
         protected CompletionCallback OnWaitServerActivityCompleted;
         protected CompletionCallback OnWaitLogActivityCompleted;
         private Delay WaitActivity;
+        private System.Runtime.CompilerServices.ConditionalWeakTable<GartaNiaEmail, string[]> emailTemplates = new System.Runtime.CompilerServices.ConditionalWeakTable<GartaNiaEmail, string[]>();
 
         #region Public Methods
 
@@ -203,8 +204,8 @@ namespace GartaNia.Workflow.ActivitiesV2
         }
 
         /// <summary>
-        /// A null e-mail is ignored; subject, body and all three recipient lists are resolved in
-        /// place.
+        /// A null e-mail is ignored; subject and body are resolved from the texts the e-mail had on
+        /// its first run, and all three recipient lists in place.
         /// </summary>
         protected void ApplyLocalDataToEmail(NativeActivityContext context, GartaNiaEmail email)
         {
@@ -212,8 +213,9 @@ namespace GartaNia.Workflow.ActivitiesV2
             {
                 return;
             }
-            email.Subject = ApplyLocalTags(email.Subject, context);
-            email.Body = ApplyLocalTags(email.Body, context);
+            string[] template = emailTemplates.GetValue(email, e => new[] { e.Subject, e.Body });
+            email.Subject = ApplyLocalTags(template[0], context);
+            email.Body = ApplyLocalTags(template[1], context);
             ApplyLocalDataToPublisherList(email.To);
             ApplyLocalDataToPublisherList(email.Bcc);
             ApplyLocalDataToPublisherList(email.Cc);
