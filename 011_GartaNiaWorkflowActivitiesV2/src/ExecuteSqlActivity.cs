@@ -25,6 +25,7 @@ namespace GartaNia.Workflow.ActivitiesV2
     public class ExecuteSqlActivity : GartaniaBaseActivity
     {
         Variable<int> currentIndex;
+        Variable<string> executedBranch;
         CompletionCallback OnWaitServerActivityCompleted;
         CompletionCallback OnChildActivityCompleted;
         Delay WaitActivity;
@@ -62,6 +63,7 @@ namespace GartaNia.Workflow.ActivitiesV2
             SuccessActivities = new Collection<Activity>();
             FailedActivities = new Collection<Activity>();
             currentIndex = new Variable<int>();
+            executedBranch = new Variable<string>();
 
         }
 
@@ -81,6 +83,7 @@ namespace GartaNia.Workflow.ActivitiesV2
             metadata.AddImplementationChild(WaitActivity);
             base.CacheMetadata(metadata);
             metadata.AddImplementationVariable(this.currentIndex);
+            metadata.AddImplementationVariable(this.executedBranch);
         }
 
         protected override void InternalExecute(NativeActivityContext context, ActivityInstance instance)
@@ -155,6 +158,7 @@ namespace GartaNia.Workflow.ActivitiesV2
                 if (ResultData.OperationResult.Status == OperationResultStatus.Success)
                 {
                     ExecutedBranchName = "Success";
+                    executedBranch.Set(context, "Success");
                     // Only a successful result copies the returned property values into the
                     // internal properties.
                     UpdateInternalProperties();
@@ -165,6 +169,7 @@ namespace GartaNia.Workflow.ActivitiesV2
                 else
                 {
                     ExecutedBranchName = "Failed";
+                    executedBranch.Set(context, "Failed");
                     this.Activities = FailedActivities;
                     CreateUpdateVariable(context, FormTag("errorMessage"), ResultData.OperationResult.GetErrorMessage());
                 }
@@ -191,16 +196,18 @@ namespace GartaNia.Workflow.ActivitiesV2
         void ExecuteChildActivities(NativeActivityContext context, ActivityInstance instance)
         {
             int index = currentIndex.Get(context);
+            string branchName = executedBranch.Get(context);
+            Collection<Activity> activities = branchName == "Success" ? SuccessActivities : FailedActivities;
 
             // Reaching the end of the branch writes the Closed tracking record; an empty branch
             // closes at once.
-            if (index == Activities.Count)
+            if (index == activities.Count)
             {
-                TrackCustomRecord(context, ExecutedBranchName, "Closed");
+                TrackCustomRecord(context, branchName, "Closed");
                 return;
             }
 
-            Activity currentActivity = this.Activities[index];
+            Activity currentActivity = activities[index];
             context.ScheduleActivity(currentActivity, OnChildActivityCompleted);
             this.currentIndex.Set(context, ++index);
         }
