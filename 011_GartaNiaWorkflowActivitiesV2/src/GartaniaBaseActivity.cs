@@ -204,12 +204,17 @@ namespace GartaNia.Workflow.ActivitiesV2
                 ApplyLocalPublisherData(publisherInformation);
             }
         }
+        private System.Runtime.CompilerServices.ConditionalWeakTable<PublisherInformation, Tuple<PublisherType, string>> publisherTemplates = new System.Runtime.CompilerServices.ConditionalWeakTable<PublisherInformation, Tuple<PublisherType, string>>();
         /// <summary>
-        /// Changes the entry in place and walks the whole ErrorPublisherInformation chain
-        /// recursively.
+        /// Changes the entry in place, from the type and identifier it had on its first run, and
+        /// walks the whole ErrorPublisherInformation chain recursively.
         /// </summary>
         protected void ApplyLocalPublisherData(PublisherInformation publisherInformation)
         {
+            var template = publisherTemplates.GetValue(publisherInformation, p => Tuple.Create(p.PublisherType, p.PublisherIdentifier));
+            publisherInformation.PublisherType = template.Item1;
+            publisherInformation.PublisherIdentifier = template.Item2;
+
             if (publisherInformation.PublisherType == PublisherType.WorkflowStarter)
             {
                 publisherInformation.PublisherType = PublisherType.User;
