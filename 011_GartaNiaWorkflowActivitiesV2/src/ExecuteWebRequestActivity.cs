@@ -152,10 +152,12 @@ namespace GartaNia.Workflow.ActivitiesV2
                     var logentry = new WorkflowActivityLogEntryDefinition();
                     logentry.TrackingLevel = (TableId)this.TableId;
                     logentry.Text = "Error executing web request: " + resultData.ExceptionMessage;
+                    var definedEntries = ActivityData.ActivityLogEntries;
                     var logEntries = ActivityData.ActivityLogEntries.ToList();
                     logEntries.Add(logentry);
                     ActivityData.ActivityLogEntries = logEntries.ToArray();
                     WriteActivityLog(context, instance);
+                    ActivityData.ActivityLogEntries = definedEntries;
 
                     try
                     {
