@@ -20,6 +20,7 @@ namespace GartaNia.Workflow.ActivitiesV2
         protected CompletionCallback OnWaitServerActivityCompleted;
         protected CompletionCallback OnWaitLogActivityCompleted;
         private Delay WaitActivity;
+        private System.Runtime.CompilerServices.ConditionalWeakTable<GartaNiaEmail, string[]> emailTemplates = new System.Runtime.CompilerServices.ConditionalWeakTable<GartaNiaEmail, string[]>();
 
         #region Public Methods
 
@@ -160,20 +161,25 @@ namespace GartaNia.Workflow.ActivitiesV2
         }
 
         /// <summary>
-        /// Log text tags are resolved in place before sending; event id 0 is passed instead of
-        /// EventId.
+        /// Log text tags are resolved for sending only, then the texts are put back; event id 0 is
+        /// passed instead of EventId.
         /// </summary>
         protected void WriteActivityLog(NativeActivityContext context, ActivityInstance instance)
         {
             try
             {
                 //Replace Tags in Log
+                var logTexts = ActivityData.ActivityLogEntries.Select(x => x.Text).ToArray();
                 foreach (var item in ActivityData.ActivityLogEntries)
                 {
                     item.Text = ApplyLocalTags(item.Text, context);
                 }
 
                 string data = GartaNia.Workflow.ActivitiesV1.ActivityData.Serialize(ActivityData);
+                for (int i = 0; i < logTexts.Length; i++)
+                {
+                    ActivityData.ActivityLogEntries[i].Text = logTexts[i];
+                }
                 string resultData = string.Empty;
                 if (SharedGartaNiaWebService.StoreActivityLog(InstanceId.ToString(), 0, data, ref resultData))
                 {
@@ -198,8 +204,8 @@ namespace GartaNia.Workflow.ActivitiesV2
         }
 
         /// <summary>
-        /// A null e-mail is ignored; subject, body and all three recipient lists are resolved in
-        /// place.
+        /// A null e-mail is ignored; subject and body are resolved from the texts the e-mail had on
+        /// its first run, and all three recipient lists in place.
         /// </summary>
         protected void ApplyLocalDataToEmail(NativeActivityContext context, GartaNiaEmail email)
         {
@@ -207,8 +213,9 @@ namespace GartaNia.Workflow.ActivitiesV2
             {
                 return;
             }
-            email.Subject = ApplyLocalTags(email.Subject, context);
-            email.Body = ApplyLocalTags(email.Body, context);
+            string[] template = emailTemplates.GetValue(email, e => new[] { e.Subject, e.Body });
+            email.Subject = ApplyLocalTags(template[0], context);
+            email.Body = ApplyLocalTags(template[1], context);
             ApplyLocalDataToPublisherList(email.To);
             ApplyLocalDataToPublisherList(email.Bcc);
             ApplyLocalDataToPublisherList(email.Cc);
