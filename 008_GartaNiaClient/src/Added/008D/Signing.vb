@@ -1,4 +1,4 @@
-' The main window's envelope jobs (GartaNiaExplorer.16.vb), written from that caller: voiding an
+' The main window's envelope jobs (GartaNiaExplorer.Signing.vb), written from that caller: voiding an
 ' envelope from its grid row and reactivating (extending) an envelope.
 Imports GartaNia.Fundamentals.Model.Signing
 

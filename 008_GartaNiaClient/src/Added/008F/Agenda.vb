@@ -1,6 +1,6 @@
 ' The agenda jobs of the main window (a new committee, a new meeting of a committee, a new agenda
 ' item of a meeting with the documents attached to it) and their forms, written from their callers
-' in this part (GartaNiaExplorer.2.vb: the agenda ribbon's buttons); committees, meetings, items and
+' in this part (GartaNiaExplorer.Agenda.vb: the agenda ribbon's buttons); committees, meetings, items and
 ' attachments are saved through the agenda model of 009.
 Namespace ActionModel
 
@@ -27,7 +27,7 @@ Namespace ActionModel
                     field = New UserInterface.Agenda.CommitteeEditField(committee)
                     title = Client.Label.GetLabel("@Agenda_NewCommittee")
                 Case Fundamentals.Enums.Job.CMD_CREATE_MEETING
-                    ' The ribbon offers the new meeting with a meeting of the committee selected (GartaNiaExplorer.3.vb): its committee is the meeting's parent (ParentId).
+                    ' The ribbon offers the new meeting with a meeting of the committee selected (GartaNiaExplorer.AgendaButtonStates.vb): its committee is the meeting's parent (ParentId).
                     Dim committeeNode As Fundamentals.Model.Nodes.NodeBase = TryCast(Tree, UI.GartaniaTreeView.AgendaTree)?.SelectedNodeBase
                     If committeeNode Is Nothing OrElse (committeeNode.NodeType <> Fundamentals.Enums.NodeType.AgendaCommittee AndAlso committeeNode.NodeType <> Fundamentals.Enums.NodeType.AgendaMeeting) Then Return DialogResult.Cancel
                     Dim meeting As Fundamentals.Model.Agenda.AgendaMeeting = Fundamentals.Model.Agenda.AgendaMeeting.Create(provider)

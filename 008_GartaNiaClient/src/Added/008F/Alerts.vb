@@ -1,4 +1,4 @@
-' The alert job of the main window (GartaNiaExplorer.8.vb: an alert that has done its work is
+' The alert job of the main window (GartaNiaExplorer.DigitalPost.vb: an alert that has done its work is
 ' executed), written from its caller; through the alert members of 009's provider.
 Namespace ActionModel
 
