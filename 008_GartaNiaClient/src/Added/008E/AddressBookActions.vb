@@ -1,5 +1,5 @@
 ' The jobs of the address book's user groups and letter mailing lists, written from their callers in
-' the main window (GartaNiaExplorer.30.vb, GartaNiaExplorer_Ribbon.vb), and the dialog that asks for
+' the main window (GartaNiaExplorer.AddressBookGroups.vb, GartaNiaExplorer_Ribbon.vb), and the dialog that asks for
 ' the name of a new group or list.
 Imports System.Windows.Forms
 
