@@ -1,5 +1,5 @@
 ' The window that imports files into a mail list, written from its caller in this part
-' (GartaNiaExplorer.37.vb: opened with the type of the current filter; on OK the filter shows the
+' (GartaNiaExplorer.MailList.vb: opened with the type of the current filter; on OK the filter shows the
 ' chosen type, for today).
 
 Namespace UserInterface.MailList

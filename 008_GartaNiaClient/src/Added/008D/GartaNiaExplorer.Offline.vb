@@ -1,6 +1,6 @@
 ' The main window's take-offline, synchronise, update-offline and both-ways buttons (their ribbon
 ' group, GartaNiaExplorer.7.Designer.vb), which no code handled: each runs its job on the file
-' selected in the tree through the action GartaNiaExplorer.37.vb's GetActionBaseForSynchronize gives
+' selected in the tree through the action GartaNiaExplorer.MailList.vb's GetActionBaseForSynchronize gives
 ' for it, filled by SetActionBaseProperties, as the global synchronisation button does.
 Namespace UserInterface.Forms
     Partial Public Class GartaNiaExplorer

@@ -1,6 +1,6 @@
 ' The forms of address book contacts (persons and companies), the dialog that creates a company
 ' by its CVR number and the window of failed mail list messages, written from their callers in
-' the main window (GartaNiaExplorer.DesktopAlertsWorker.vb, GartaNiaExplorer.AddressBookCommon.vb, GartaNiaExplorer.37.vb).
+' the main window (GartaNiaExplorer.DesktopAlertsWorker.vb, GartaNiaExplorer.AddressBookCommon.vb, GartaNiaExplorer.MailList.vb).
 Imports System.Windows.Forms
 
 Namespace UserInterface.Designer
