@@ -1,4 +1,4 @@
-' The user's own setting values as the main window reads them (GartaNiaExplorer.63.vb:
+' The user's own setting values as the main window reads them (GartaNiaExplorer.Properties.vb:
 ' Settings.UserSettingsDictionary.GetSetting(SettingEnum.X)), from the user's preferences.
 
 Partial Friend NotInheritable Class Settings
