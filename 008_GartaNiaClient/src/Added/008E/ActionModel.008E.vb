@@ -234,7 +234,7 @@ End Namespace
 
 Namespace Global.GartaNia.Client
     ''' <summary>
-    ''' The Windows credential store: removes a stored sign-in (GartaNiaExplorer.83.vb, at Entra ID
+    ''' The Windows credential store: removes a stored sign-in (GartaNiaExplorer.BasicSettings.vb, at Entra ID
     ''' log-out). Where the store is not there (not Windows) nothing is stored, so nothing is removed.
     ''' </summary>
     Public NotInheritable Class CredentialManagerAPI

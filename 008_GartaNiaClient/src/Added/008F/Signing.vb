@@ -1,4 +1,4 @@
-' The signing request of a document (GartaNiaExplorer.85.vb: the request-signing buttons start it as
+' The signing request of a document (GartaNiaExplorer.PdfSigningAndPortalLinks.vb: the request-signing buttons start it as
 ' a document job), written from its caller: the envelope with its signer and the document's content
 ' goes to the signing service through 044 SigningServer, and is kept through 009's envelope model.
 Namespace ActionModel
