@@ -1,5 +1,5 @@
 ' The skin manager and the rules list that the meta forms explorer opens from its ribbon, written
-' from their callers in this part (MetaFormsExplorerForm.6.vb): the skins and the runtime rules
+' from their callers in this part (MetaFormsExplorerForm.DesignerTools.vb): the skins and the runtime rules
 ' of the meta forms, as the model loads and saves them.
 
 Namespace UserInterface.MetaFormSkinManager

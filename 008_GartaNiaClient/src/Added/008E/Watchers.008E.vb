@@ -1,5 +1,5 @@
 ' The data key tag of a tree node as the meta forms explorer passes it to RefreshChildren
-' (MetaFormsExplorerForm.4.vb), written from that caller.
+' (MetaFormsExplorerForm.ToolButtons.vb), written from that caller.
 
 Namespace Watchers
     Partial Public NotInheritable Class GartaniaTreeNodeWatcher
