@@ -1,4 +1,4 @@
-' The named system settings the client's start reads as Settings.X.Value.Value (My/MyApplication.3.vb),
+' The named system settings the client's start reads as Settings.X.Value.Value (My/MyApplication.UpdateAndProviderEvents.vb),
 ' written from those callers: a drop-down setting gives the user's choice, a text setting its text.
 ' The cloud update location (FTP_HTTPS_*) has no system setting; it is read from the client's
 ' configuration file (appSettings), empty when absent.

@@ -1,4 +1,4 @@
-' Services the client's start calls (My/MyApplication.vb, My/MyApplication.3.vb), written from those
+' Services the client's start calls (My/MyApplication.vb, My/MyApplication.UpdateAndProviderEvents.vb), written from those
 ' callers: starting the workflows the server hands to the client, and the cloud update of the client
 ' from the customer's FTP/HTTPS update location.
 
