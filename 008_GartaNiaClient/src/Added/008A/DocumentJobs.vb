@@ -1,5 +1,5 @@
 ' The jobs the main window's ribbon buttons, context menus and grid start on documents and in files
-' (GartaNiaExplorer.69/.71/.72/.77/.78.vb and the context menu runtime), written from those callers:
+' (GartaNiaExplorer.OrganizationCreate/.CheckInCheckOut/.BaseClassEvents/.DocumentActions/.RecycleBinAndViews.vb and the context menu runtime), written from those callers:
 ' each runs through the model's own calls of 009 (documents created from uploaded files, checked out,
 ' checked in, their versions, deleted and restored) and shows its result in the tree and the explorer
 ' it was started from.

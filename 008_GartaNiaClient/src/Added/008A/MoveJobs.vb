@@ -1,6 +1,6 @@
-' The jobs of the main window's cut, copy and paste keys (GartaNiaExplorer.10/.11.vb: CopyCutPasteAction,
-' ClipboardAction) and of its organisational unit and OU folder buttons and menus (GartaNiaExplorer.69/
-' .70.vb and the context menu runtime: OUAction, OUFolderAction), written from those callers: each runs
+' The jobs of the main window's cut, copy and paste keys (GartaNiaExplorer.HotKeys/.MouseDownRedirect.vb: CopyCutPasteAction,
+' ClipboardAction) and of its organisational unit and OU folder buttons and menus (GartaNiaExplorer.OrganizationCreate/
+' .PropertiesAndDelete.vb and the context menu runtime: OUAction, OUFolderAction), written from those callers: each runs
 ' through the model's own calls of 009 (moves through ItemMoveHelper, as a drop in the tree does) and
 ' shows its result in the tree and the explorer it was started from.
 Imports System.Windows.Forms

@@ -1,5 +1,5 @@
 ' Enums and ids the main window and the user forms name and no file holds, written from their callers
-' (GartaNiaExplorer.31/.41/.44/.49.vb, EditCurrentUserPasswordForm.vb): only the members used.
+' (GartaNiaExplorer.AddressBookSearch/.SearchResults/.StyleAndTaskList/.DocumentChecks.vb, EditCurrentUserPasswordForm.vb): only the members used.
 
 Namespace Global.GartaNia.Fundamentals.Model.AddressBook
     ''' <summary>The column layouts of the address book's contact lists (SearchArguments.ColumnView).</summary>

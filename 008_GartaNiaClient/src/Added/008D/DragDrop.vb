@@ -1,5 +1,5 @@
 ' The drag-and-drop helpers of the main window, written from their callers in this part
-' (GartaNiaExplorer.32-.36.vb): the checks and moves of dragged nodes (ItemMoveHelper, ItemCopyHelper),
+' (GartaNiaExplorer.DragDropFeedback/.DragDropFiles/.ControlsDragDrop/.ExplorerDragDrop/.AsyncDrop.vb): the checks and moves of dragged nodes (ItemMoveHelper, ItemCopyHelper),
 ' the data object of a drag that starts inside the client (ShellIntegration.ShellDataObject) and
 ' the reader of files dragged out of Outlook (GartaNiaExplorerDragDrop.Outlook).
 Imports DevComponents.AdvTree

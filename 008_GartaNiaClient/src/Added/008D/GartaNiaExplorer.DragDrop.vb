@@ -1,4 +1,4 @@
-' The main window's drag-and-drop helpers its handlers call (GartaNiaExplorer.15/.32-.36/.39/.68/.84.vb),
+' The main window's drag-and-drop helpers its handlers call (GartaNiaExplorer.MediaExplorer/.DragDropFeedback/.DragDropFiles/.ControlsDragDrop/.ExplorerDragDrop/.AsyncDrop/.SearchByCriteria/.RefreshGrid/.PreviewAndPdf.vb),
 ' written from those callers: what a selection holds, whether a drop may go to a node, the files a
 ' drop carries, the highlighted row under the cursor and the refresh after a move.
 Imports DevComponents.AdvTree

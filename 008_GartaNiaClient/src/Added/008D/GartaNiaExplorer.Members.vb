@@ -1,5 +1,5 @@
 ' Members of the main window its other pieces call and no piece holds, written from those callers
-' (GartaNiaExplorer.2/.9/.19/.21.vb): window show states, permission look-ups past the cache, the
+' (GartaNiaExplorer.Agenda/.DigitalPostReports/.LocateDnoItems/.DnoViewChecks.vb): window show states, permission look-ups past the cache, the
 ' shortcut text of ribbon buttons and the action object of a meeting job.
 Imports GartaNia.Fundamentals.Enums
 

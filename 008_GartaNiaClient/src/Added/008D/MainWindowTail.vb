@@ -1,5 +1,5 @@
 ' The rest of what the main window's pieces call and no file holds, written from those callers
-' (GartaNia.Explorer.vb, GartaNiaExplorer.10/.15/.30/.46.vb): the note hotkey, the debug info
+' (GartaNia.Explorer.vb, GartaNiaExplorer.HotKeys/.MediaExplorer/.AddressBookGroups/.TaskRefresh.vb): the note hotkey, the debug info
 ' window, the slide show settings, the log button, the group info and the action and picker classes
 ' of the task and search criteria jobs.
 Imports GartaNia.Fundamentals.Enums

@@ -1,7 +1,7 @@
 ' The actions the main window builds for form data, favourite folders, form folders and user
-' defined menus (GartaNiaExplorer.69/.70/.79/.80.vb), written from those callers: what the action
+' defined menus (GartaNiaExplorer.OrganizationCreate/.PropertiesAndDelete/.ActionBase/.ExternalPublish.vb), written from those callers: what the action
 ' carries beyond ActionBase, and the form folder's jobs; the forms explorer's delete of a form and
-' its set-as-default (MetaFormsExplorerForm.4/.5.vb).
+' its set-as-default (MetaFormsExplorerForm.ToolButtons/.FieldDesigner.vb).
 
 Namespace ActionModel
 

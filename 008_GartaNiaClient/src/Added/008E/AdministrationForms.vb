@@ -1,5 +1,5 @@
 ' The administration windows the main window opens from its administration panel and ribbon
-' (GartaNiaExplorer.66/.76/.77/.79/.81/.82/.83.vb), written from those callers: each lists the
+' (GartaNiaExplorer.Menus/.SaveAndSendDocument/.DocumentActions/.ActionBase/.ExternalPublishWorkflow/.Closing/.BasicSettings.vb), written from those callers: each lists the
 ' records of its model (loaded through the provider when the window opens); the windows whose
 ' records the model of this version does not hold list nothing.
 Imports System.Windows.Forms

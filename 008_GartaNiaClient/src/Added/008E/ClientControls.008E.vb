@@ -1,5 +1,5 @@
 ' Members of the ribbon controls and of the server feature ad that the main window
-' (GartaNiaExplorer.63/.83.vb) uses, written from those callers.
+' (GartaNiaExplorer.Properties/.BasicSettings.vb) uses, written from those callers.
 Imports System.Runtime.CompilerServices
 
 Namespace UserInterface.Forms

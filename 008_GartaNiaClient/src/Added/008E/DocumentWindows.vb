@@ -1,5 +1,5 @@
 ' The check-in windows, the picture explorer and the external publish report that the main
-' window uses (GartaNiaExplorer.71/.74/.81.vb), written from those callers.
+' window uses (GartaNiaExplorer.CheckInCheckOut/.OUTreeAndJournal/.ExternalPublishWorkflow.vb), written from those callers.
 Imports System.Windows.Forms
 
 Namespace Global.GartaNia.Client.Forms

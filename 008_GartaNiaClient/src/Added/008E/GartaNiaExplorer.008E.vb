@@ -1,4 +1,4 @@
-' Helpers of the main window that its pieces GartaNiaExplorer.50-.86.vb and
+' Helpers of the main window that its pieces in UserInterface/Forms and
 ' GartaNiaExplorer_Ribbon_AddressBook.vb call and no file holds, written from those callers.
 Imports System.Windows.Forms
 Imports DevComponents.DotNetBar

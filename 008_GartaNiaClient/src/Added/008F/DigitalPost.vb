@@ -1,4 +1,4 @@
-' The digital post jobs of the main window (GartaNiaExplorer.8/.9.vb: the shipment's failed messages
+' The digital post jobs of the main window (GartaNiaExplorer.DigitalPost/.DigitalPostReports.vb: the shipment's failed messages
 ' sent again, the selected messages sent, a message's receipt shown), written from their callers;
 ' the messages go out through the digital post members of 009's model (the server hands them to the
 ' post service).

@@ -1,4 +1,4 @@
-' The journal jobs of the main window (GartaNiaExplorer.74/.75.vb: a new journal item under the
+' The journal jobs of the main window (GartaNiaExplorer.OUTreeAndJournal/.JournalAndSendShortcut.vb: a new journal item under the
 ' selected one or at the top, an item's properties, deleting an item) and the form of a journal item,
 ' written from their callers; items are saved through the taxonomy item model of 009.
 Namespace ActionModel

@@ -1,5 +1,5 @@
 ' The task jobs of the main window (a new task on a node, a task's form, a task list made or renamed)
-' and the form of a task, written from their callers in this part (GartaNiaExplorer.44/.45/.46.vb, the
+' and the form of a task, written from their callers in this part (GartaNiaExplorer.StyleAndTaskList/.TaskButtons/.TaskRefresh.vb, the
 ' task buttons, grids and the task list tree); tasks and task lists are made, loaded and saved through
 ' the model of 009.
 Namespace ActionModel
