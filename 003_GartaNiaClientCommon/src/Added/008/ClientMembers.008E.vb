@@ -1,5 +1,5 @@
 ' Members the client's (008) main window uses on 003's login form, written from their callers there
-' (GartaNiaExplorer.81/.83.vb).
+' (GartaNiaExplorer.ExternalPublishWorkflow/.BasicSettings.vb).
 
 Namespace Global.GartaNia.Client
     Partial Public Class LoginForm

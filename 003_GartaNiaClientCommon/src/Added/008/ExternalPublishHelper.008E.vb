@@ -1,5 +1,5 @@
 ' Publishing, republishing and unpublishing on external sites as the client's (008) main window
-' calls them (GartaNiaExplorer.80/.81.vb): failures are logged and shown to the user.
+' calls them (GartaNiaExplorer.ExternalPublish/.ExternalPublishWorkflow.vb): failures are logged and shown to the user.
 
 Namespace Global.GartaNia.Client.UserInterface.Forms.ExternalPublish
     Partial Public NotInheritable Class ExternalPublishHelper

@@ -1,5 +1,5 @@
 ' The offline jobs of a file (case) that the main window's take-offline, update-offline and synchronise
-' buttons start on the selected file (GartaNiaExplorer.37.vb, GetActionBaseForSynchronize), written from
+' buttons start on the selected file (GartaNiaExplorer.MailList.vb, GetActionBaseForSynchronize), written from
 ' those callers and 009's offline pieces: documents.xml and files.xml of the offline folder
 ' (OfflineStorage), the offline modification log, and the offline provider, which answers from them.
 Namespace Global.GartaNia.Client.ActionModel

@@ -1,5 +1,5 @@
 ' Members the client's (008) main window uses on the model, written from its callers there
-' (GartaNiaExplorer.63/.72/.76/.77/.81/.86.vb, GartaNiaExplorer_Ribbon_AddressBook.vb).
+' (GartaNiaExplorer.Properties/.BaseClassEvents/.SaveAndSendDocument/.DocumentActions/.ExternalPublishWorkflow/.FavouritesView.vb, GartaNiaExplorer_Ribbon_AddressBook.vb).
 Imports GartaNia.Fundamentals.Enums
 
 Namespace Model.Nodes

@@ -1,4 +1,4 @@
-' Loading a document by its number, as the client's start (008 My/MyApplication.4.vb, a .dno file
+' Loading a document by its number, as the client's start (008 My/MyApplication.DnoAndCommandLineKeys.vb, a .dno file
 ' names the document by number) and its main window call it.
 
 Namespace Model

@@ -1,4 +1,4 @@
-' The drop-down choices the client's start (008 My/MyApplication.3.vb) compares its named settings
+' The drop-down choices the client's start (008 My/MyApplication.UpdateAndProviderEvents.vb) compares its named settings
 ' with: other names of existing choices.
 
 Namespace Model.Setting

@@ -1,4 +1,4 @@
-' What the client's start (008 My/MyApplication.2.vb) hands to the licence service: the unsent
+' What the client's start (008 My/MyApplication.VersionCheckAndSendEvent.vb) hands to the licence service: the unsent
 ' exceptions in batches, the feature tracks of the previous weeks and the installation id, and the
 ' licence read with its error text. Written from that caller; the licence check itself is unchanged.
 

@@ -1,5 +1,5 @@
 ' Whether a node of a tree path is a root of the client's trees, as the main window (008
-' GartaNiaExplorer.19.vb) checks before it locates a path in its tree.
+' GartaNiaExplorer.LocateDnoItems.vb) checks before it locates a path in its tree.
 
 Namespace Model.Nodes
     Partial Public MustInherit Class NodeBase

@@ -1,5 +1,5 @@
 ' Which committee and meeting jobs the current user may start, and whether an agenda item may be
-' deleted, as the client's agenda ribbon (008 GartaNiaExplorer.3/.4.vb) asks; the rules follow the
+' deleted, as the client's agenda ribbon (008 GartaNiaExplorer.AgendaButtonStates/.AgendaAndAlertWorker.vb) asks; the rules follow the
 ' committee permissions the folder checks of AgendaFunctions use.
 
 Namespace Agenda

@@ -1,4 +1,4 @@
-' Helpers of the client's (008) forms, written from their callers there: GartaNiaExplorer.82.vb
+' Helpers of the client's (008) forms, written from their callers there: GartaNiaExplorer.Closing.vb
 ' (handlers dropped when the main window closes) and SynonymEditField.vb (the word check).
 
 Namespace Global.GartaNia.Client

@@ -1,5 +1,5 @@
 ' The shortcut of a hot key defined per object (action, node type, record), as the client's (008)
-' main window puts it on its external publish buttons (GartaNiaExplorer.80.vb).
+' main window puts it on its external publish buttons (GartaNiaExplorer.ExternalPublish.vb).
 Namespace Global.GartaNia.Client.UserInterface.Forms
     Partial Public NotInheritable Class HotKeysManager
         ''' <summary>Puts the shortcut of the edited item key (user's, else the setting's, else the default) on item.</summary>

@@ -1,4 +1,4 @@
-' The message box with an icon argument as the client's start (008 My/MyApplication.3.vb) calls it.
+' The message box with an icon argument as the client's start (008 My/MyApplication.UpdateAndProviderEvents.vb) calls it.
 Imports Microsoft.WindowsAPICodePack.Dialogs
 
 Namespace Global.GartaNia.Client.Common

@@ -1,4 +1,4 @@
-' The signing helpers the client's main window (008 GartaNiaExplorer.16/.47/.49.vb) calls, written from
+' The signing helpers the client's main window (008 GartaNiaExplorer.Signing/.CheckRibbonButtons/.DocumentChecks.vb) calls, written from
 ' those callers: whether an envelope may be voided, reloading an envelope, the error message of a
 ' signing call, the activities (signers and their states) of an envelope and whether the signing form
 ' may be sent.
