@@ -1,5 +1,5 @@
 ' The item and delegate types of the e-mail import wizard that its pieces use and none of them
-' holds, written from their callers in ImportEMail.6.vb and ImportEMail.8.vb.
+' holds, written from their callers in ImportEMail.AttachmentsGrid.vb and ImportEMail.BeforeArchive.vb.
 
 Partial Public Class ImportEMail
 

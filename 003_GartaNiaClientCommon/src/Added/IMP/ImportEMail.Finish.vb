@@ -1,6 +1,6 @@
 ' The e-mail import wizard's second page and its Finish: no piece loaded the second page when it
 ' is shown (IsSecondPageLoaded is declared and never set) nor joined the wizard's Finish button to
-' the step that archives the mails (ArchiveStepSelected, ImportEMail.7.vb).
+' the step that archives the mails (ArchiveStepSelected, ImportEMail.ArchiveStep.vb).
 
 Partial Public Class ImportEMail
 
