@@ -17,7 +17,7 @@ Namespace Model.Setting
         Private Const SETTINGID_COPY_PARTS_TO_PARENT_User As SettingEnum = CType(427, SettingEnum)
         Private Const SETTINGID_COPY_PARTS_TO_PARENT_UserGroup As SettingEnum = CType(428, SettingEnum)
 
-        ' The settings that Values.5 reads under these names, matched by the getter each one serves:
+        ' The settings that Values.SharedHelpers reads under these names, matched by the getter each one serves:
         ' the TeamViewer start parameter, the three document title templates, the send-to text and
         ' the default template design.
         Private Const TEAMVIEWER_LINK As SettingEnum = SettingEnum.StartNetviewerCommandParameter
