@@ -1,4 +1,4 @@
-' The client's administration panel and the current user's own forms (issue 21), behind the licence
+' The client's administration panel and the current user's own forms, behind the licence
 ' checks, signed in as demo (an administrator in the stand-in's data): each test runs one job in the
 ' client's own process (ExplorerTry.RunInOwnProcess), working the main window's own buttons, and then
 ' reads what the job printed and what the stand-in saved in its data file.
@@ -162,7 +162,7 @@ Public Class AdministrationTests
     End Sub
 
     ''' <summary>
-    ''' Issue 47: the client's start (demo signed on as this process's Windows account, which runs the update check)
+    ''' The client's start (demo signed on as this process's Windows account, which runs the update check)
     ''' asks the stand-in where a newer client lies (ClientLocation), finds none and goes on; the active users, the
     ''' noise list editor, the property change rules and the diagnostics show the data and save the edits.
     ''' </summary>

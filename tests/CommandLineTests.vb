@@ -1,4 +1,4 @@
-' The client's command-line starts (issue 42) behind its licence checks: the client begun as ExplorerTry
+' The client's command-line starts behind its licence checks: the client begun as ExplorerTry
 ' begins it, in a process of its own, with the arguments Windows hands to a start after the exe's name
 ' (a double-click on a .dno link of 016, the Explorer's Send to menu), demo/demo in its login form,
 ' against the application-server stand-in. The module <Job>Try works the main window once it is open.

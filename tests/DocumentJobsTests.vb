@@ -2,7 +2,7 @@
 Imports System.Reflection
 Imports System.Windows.Forms
 
-' The client's document jobs (issue 17) in GartaNiaExplorer behind its licence checks, against the
+' The client's document jobs in GartaNiaExplorer behind its licence checks, against the
 ' application-server stand-in: each job is started from the main window's own ribbon buttons, tree
 ' and grid (DocumentJobsTry, run in the client's process by ExplorerTry), saved on the stand-in and
 ' read back from its data file; a second log-in (DocumentJobsAgainTry) lists what the first made.

@@ -2,7 +2,7 @@
 Imports System.Reflection
 Imports System.Windows.Forms
 
-' The client's document jobs of issue 17 that move and rename (GartaNiaExplorer behind its licence
+' The client's document jobs that move and rename (GartaNiaExplorer behind its licence
 ' checks, against the application-server stand-in): a document from a template, renames in the
 ' properties windows, a move by cut and paste and a copy, each done with the mouse and keys on the
 ' main window's own buttons, tree and grid (DocumentMoveTry, run in the client's process by

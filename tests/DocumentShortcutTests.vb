@@ -1,7 +1,7 @@
 ﻿Imports System.IO
 Imports System.Windows.Forms
 
-' The client's shortcuts, its recycle bin and favourites (issue 17) in GartaNiaExplorer behind its licence
+' The client's shortcuts, its recycle bin and favourites in GartaNiaExplorer behind its licence
 ' checks, against the application-server stand-in: each job runs in a log-in of its own (its Try
 ' module, in the client's process), from the main window's own ribbon buttons, tree and grid, and
 ' is read back from the stand-in's data; each next log-in first lists what the one before made.

@@ -1,4 +1,4 @@
-' The client's forms (issue 30), behind the licence checks, signed in as demo: the jobs run in the
+' The client's forms, behind the licence checks, signed in as demo: the jobs run in the
 ' client's own process (ExplorerTry.RunInOwnProcess), working the main window's own buttons; the test
 ' reads what they printed and what the stand-in saved in its data file.
 Public Class FormsTests

@@ -1,4 +1,4 @@
-' Offline work on a file (issue 30), behind the licence checks, signed in as demo: the file is taken
+' Offline work on a file, behind the licence checks, signed in as demo: the file is taken
 ' offline with the main window's take-offline button, one of its documents is changed through the
 ' offline provider without an online one (as the client works offline), its content edited there, and
 ' the synchronise button sends both back; the test reads what the child printed and the stand-in's data.

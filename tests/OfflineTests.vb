@@ -1,4 +1,4 @@
-' Working offline (issue 30), behind the licence checks, signed in as demo: the client's offline mode
+' Working offline, behind the licence checks, signed in as demo: the client's offline mode
 ' (what its offline start key runs) in the client's own process; the test reads what it printed.
 Public Class OfflineTests
 

@@ -2,7 +2,7 @@ Imports System.IO
 Imports System.Windows.Forms
 Imports GartaNia.Fundamentals.Model
 
-' More jobs of the client's other ribbon tabs (issue 20), as TabsTests runs them: the agenda's
+' More jobs of the client's other ribbon tabs, as TabsTests runs them: the agenda's
 ' meeting stages, its folders and the properties and delete jobs of its committees and meetings, republishing a
 ' document on an external site, and sending several documents for signing in one envelope.
 Public Class TabsMoreTests

@@ -3,7 +3,7 @@ Imports System.Reflection
 Imports System.Windows.Forms
 Imports GartaNia.Fundamentals.Model
 
-' The client's other ribbon tabs (issue 20) behind the licence checks: each test starts the
+' The client's other ribbon tabs behind the licence checks: each test starts the
 ' application-server stand-in with a data file of its own, runs its job in the client's own process
 ' (ExplorerTry.RunInOwnProcess: the module <Job>Try works the main window as demo), and checks what
 ' the client printed and what the stand-in stored. Another user's part (second) goes through 009's

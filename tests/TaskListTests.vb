@@ -1,4 +1,4 @@
-' The task lists of the client's Tasks tab (issue 41) behind the licence checks: demo makes and renames
+' The task lists of the client's Tasks tab behind the licence checks: demo makes and renames
 ' them with the mouse and keys (UserInput) in the client's own process (ExplorerTry.RunInOwnProcess), and
 ' a new log-in shows them again.
 Public Class TaskListTests

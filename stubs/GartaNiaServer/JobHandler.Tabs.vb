@@ -1,5 +1,5 @@
-' Stands in for the jobs of the GartaNia application server behind the client's other ribbon tabs
-' (issue 20): the tasks (notifications of the task type) and their task lists and types, the alerts
+' Stands in for the jobs of the GartaNia application server behind the client's other ribbon tabs:
+' the tasks (notifications of the task type) and their task lists and types, the alerts
 ' of a user and the subscriptions (alerts set on a document or file) that make them, the agenda
 ' (committees, meetings, agenda items and the documents attached to them), the journal's items and
 ' the items filed under a journal item, the digital post shipments and their messages (sent through

@@ -1,5 +1,5 @@
-' Stands in for the task list jobs of the GartaNia application server beside those of JobHandler.Tabs.vb
-' (issue 41): the task lists as the level of the client's task list tree, whether a name is free, and
+' Stands in for the task list jobs of the GartaNia application server beside those of JobHandler.Tabs.vb:
+' the task lists as the level of the client's task list tree, whether a name is free, and
 ' whether a list holds tasks. Each answers from the TaskList and TaskNotification records of the data file.
 Partial Public Class JobHandler
 
