@@ -1,5 +1,5 @@
 ' The explorers that the main window places, written from their callers in this part.
-' (GartaniaTreeView, the base of the trees, stands in 003: 003/src/GartaNia/Client/UI/GartaniaTreeView/GartaniaTreeView.008B.vb.)
+' (GartaniaTreeView, the base of the trees, stands in 003: 003/src/GartaNia/Client/UI/GartaniaTreeView/GartaniaTreeView.vb.)
 
 Namespace UserInterface.Task
 
