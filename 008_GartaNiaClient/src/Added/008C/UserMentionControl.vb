@@ -1,5 +1,5 @@
 ' The user list of the mention control of the designed forms, as the client's start
-' (My/MyApplication.2.Designer.vb) warms it up: the users are loaded in the background once.
+' (My/MyApplication.StartupShutdownAndWorkers.vb) warms it up: the users are loaded in the background once.
 
 Namespace Designer.BuildInControls
 
