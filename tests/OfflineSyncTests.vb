@@ -85,7 +85,7 @@ Public Module OfflineSyncTry
 
     ''' <summary>
     ''' Clicks the main window's ribbon button and waits for its job. Not a user's press: the buttons lie in
-    ''' OrganizationOfflineItemContainer, which the designer hides (GartaNiaExplorer.7.Designer.vb 309) and adds to
+    ''' OrganizationOfflineItemContainer, which the designer hides (GartaNiaExplorer.InitializeComponentPart9.Designer.vb 309) and adds to
     ''' no ribbon bar, and which nothing of the client shows.
     ''' </summary>
     Private Sub ClickRibbonButton(explorer As Windows.Forms.Form, name As String)

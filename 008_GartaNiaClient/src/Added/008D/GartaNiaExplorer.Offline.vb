@@ -1,5 +1,5 @@
 ' The main window's take-offline, synchronise, update-offline and both-ways buttons (their ribbon
-' group, GartaNiaExplorer.7.Designer.vb), which no code handled: each runs its job on the file
+' group, GartaNiaExplorer.InitializeComponentPart9.Designer.vb), which no code handled: each runs its job on the file
 ' selected in the tree through the action GartaNiaExplorer.MailList.vb's GetActionBaseForSynchronize gives
 ' for it, filled by SetActionBaseProperties, as the global synchronisation button does.
 Namespace UserInterface.Forms
