@@ -241,7 +241,7 @@ Partial Public Class JobHandler
                  "MetaForm_Field_Model_LoadResponsibleField", "GetPathPathElement", "SaveEmailDestinationLog", "GetAllOutlookExclusion", "DocumentType_LoadAll", "GetDocumentDirectionList", "LoadPreferencesByUserIdNew"
                 Return RunImportJob(name, p, caller)
 
-            ' ---- the client's password change and home directory (JobHandler.T008.vb) ----
+            ' ---- the client's password change and home directory (JobHandler.CurrentUser.vb) ----
             Case "User_PasswordHistory_AlreadyUsed", "User_SetHomeDirectory"
                 Return RunCurrentUserJob(name, p, caller)
 
@@ -353,7 +353,7 @@ Partial Public Class JobHandler
             Case "LoadPermission", "HasPermission"
                 Return RunPermissionJob(name, p, caller)
 
-            ' ---- the Office add-in's save wizard: where a mail was filed before (JobHandler.ADD3.vb) ----
+            ' ---- the Office add-in's save wizard: where a mail was filed before (JobHandler.MailDestination.vb) ----
             Case "LoadEmailDestinationLogByEmailKey"
                 Return RunMailDestinationJob(name, p, caller)
 
