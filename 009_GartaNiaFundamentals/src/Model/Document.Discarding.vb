@@ -1,7 +1,7 @@
 Namespace Model
     Partial Public Class Document
 
-        ' Added for 036 (webhook JSON models); the same rules as File.Discarded and FileFolder.InDiscardingRecycleBin.
+        ' Read by 036's webhook JSON models; the same rules as File.Discarded and FileFolder.InDiscardingRecycleBin.
         Public ReadOnly Property Discarded As Boolean
             Get
                 Return AutomaticDiscardingState = Enums.DiscardingState.Discarded
