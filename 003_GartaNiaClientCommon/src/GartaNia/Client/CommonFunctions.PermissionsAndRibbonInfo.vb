@@ -1,5 +1,5 @@
 ' Helpers of the client's (008) main window on the permission caches and the ribbon, written
-' from their callers there (GartaNiaExplorer.PdfAndFormChecks/.EnabledChangedAndShowVersion/.LocateAndLoad/.ExternalPublish/.ExternalPublishWorkflow.vb, GartaNiaExplorer.design.vb).
+' from their callers there (GartaNiaExplorer.PdfAndFormChecks/.EnabledChangedAndShowVersion/.LocateAndLoad/.ExternalPublish/.ExternalPublishWorkflow.vb, GartaNiaExplorer.QuickSearchLocate.vb).
 
 Namespace Global.GartaNia.Client
     Partial Public NotInheritable Class CommonFunctions
