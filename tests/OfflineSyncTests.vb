@@ -1,4 +1,4 @@
-' Offline work on a file (issue 30), behind the licence checks, signed in as demo: the file is taken
+' Offline work on a file, behind the licence checks, signed in as demo: the file is taken
 ' offline with the main window's take-offline button, one of its documents is changed through the
 ' offline provider without an online one (as the client works offline), its content edited there, and
 ' the synchronise button sends both back; the test reads what the child printed and the stand-in's data.
@@ -85,7 +85,7 @@ Public Module OfflineSyncTry
 
     ''' <summary>
     ''' Clicks the main window's ribbon button and waits for its job. Not a user's press: the buttons lie in
-    ''' OrganizationOfflineItemContainer, which the designer hides (GartaNiaExplorer.7.Designer.vb 309) and adds to
+    ''' OrganizationOfflineItemContainer, which the designer hides (GartaNiaExplorer.InitializeComponentPart9.Designer.vb 309) and adds to
     ''' no ribbon bar, and which nothing of the client shows.
     ''' </summary>
     Private Sub ClickRibbonButton(explorer As Windows.Forms.Form, name As String)
