@@ -23,7 +23,7 @@ Namespace Model
         Public ReadOnly Property IsNotJournalizedDailyMailDocument As Boolean
             Get
                 If FileId > 0 Then Return False
-                Return ParentType = Enums.NodeType.DailyMailFolder AndAlso ParentId = 84
+                Return ParentType = Enums.NodeType.DailyMailFolder AndAlso ParentId = Enums.VirtualNodeType.DailyMailRoot
             End Get
         End Property
 

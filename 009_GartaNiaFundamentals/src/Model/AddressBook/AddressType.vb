@@ -48,7 +48,7 @@ Namespace Model.AddressBook
         Public Shared Function GetOutlookAddressTypeByName(ByVal name As String) As OutlookAddressType
             Dim result As OutlookAddressType
             If Not String.IsNullOrEmpty(name) AndAlso System.Enum.TryParse(name.Trim(), True, result) AndAlso System.Enum.IsDefined(GetType(OutlookAddressType), result) Then Return result
-            Return CType(0, OutlookAddressType)
+            Return OutlookAddressType.None
         End Function
 
         Public Shared Function Create(ByVal provider As Provider) As AddressType

@@ -47,7 +47,7 @@ Namespace Model.AddressBook
         Public Shared Function GetOutlookEmailAddressTypeByName(ByVal name As String) As OutlookEmailAddressType
             Dim result As OutlookEmailAddressType
             If Not String.IsNullOrEmpty(name) AndAlso System.Enum.TryParse(name.Trim(), True, result) AndAlso System.Enum.IsDefined(GetType(OutlookEmailAddressType), result) Then Return result
-            Return CType(0, OutlookEmailAddressType)
+            Return OutlookEmailAddressType.None
         End Function
 
         Public Shared Function Create(ByVal provider As Provider) As EmailAddressType

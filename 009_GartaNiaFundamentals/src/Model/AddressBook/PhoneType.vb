@@ -51,7 +51,7 @@ Namespace Model.AddressBook
         Public Shared Function GetOutlookPhoneTypeByName(ByVal name As String) As OutlookPhoneType
             Dim result As OutlookPhoneType
             If Not String.IsNullOrEmpty(name) AndAlso System.Enum.TryParse(name.Trim(), True, result) AndAlso System.Enum.IsDefined(GetType(OutlookPhoneType), result) Then Return result
-            Return CType(0, OutlookPhoneType)
+            Return OutlookPhoneType.None
         End Function
 
         Public Shared Function Create(ByVal provider As Provider) As PhoneType

@@ -75,7 +75,7 @@ Namespace Model.Agenda
     ''' </summary>
     Public ReadOnly Property Image As Images
       Get
-        Return Document.GetImage(".pdf".ToLower, Enums.DocumentType.Annotated, False, LinkType.FolderPath, False, False, False, False, 0, False, False, False, False, CType(-1, SigningEnums.SigningType))
+        Return Document.GetImage(".pdf".ToLower, Enums.DocumentType.Annotated, False, LinkType.FolderPath, False, False, False, False, 0, False, False, False, False, SigningEnums.SigningType.NotDefined)
       End Get
     End Property
 

@@ -226,12 +226,12 @@ Namespace Model.Explorers
         ''' <summary>
         ''' -1 means the type is unset. ToXml leaves the type out in that case.
         ''' </summary>
-        Public Property FieldType As BaseFieldType = -1
+        Public Property FieldType As BaseFieldType = BaseFieldType.Unknown
 
         ' "Field" for a column that shows a field (one whose FieldType is set).
         Public ReadOnly Property Type As String
             Get
-                Return If(FieldType = CType(-1, BaseFieldType), String.Empty, "Field")
+                Return If(FieldType = BaseFieldType.Unknown, String.Empty, "Field")
             End Get
         End Property
 

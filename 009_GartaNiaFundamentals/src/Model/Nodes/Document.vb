@@ -250,7 +250,7 @@ Public Class Document
 			' A document with a positive FileId is never reported here, whatever its parent is.
 			If FileId > 0 Then Return False
 			If ParentNodeType = Enums.NodeType.DailyMailFolder Then
-				If Parent = 84 Then
+				If Parent = Enums.VirtualNodeType.DailyMailRoot Then
 					Return True
 				End If
 			End If

@@ -13,9 +13,9 @@ Namespace Model.Setting
         End Enum
 
         ''' <summary>The settings (ids 425, 427 and 428) that say whether a document's contact, user and role parts are copied to its parent file.</summary>
-        Private Const SETTINGID_COPY_PARTS_TO_PARENT As SettingEnum = CType(425, SettingEnum)
-        Private Const SETTINGID_COPY_PARTS_TO_PARENT_User As SettingEnum = CType(427, SettingEnum)
-        Private Const SETTINGID_COPY_PARTS_TO_PARENT_UserGroup As SettingEnum = CType(428, SettingEnum)
+        Private Const SETTINGID_COPY_PARTS_TO_PARENT As SettingEnum = SettingEnum.CopyDocumentContactsPartsToParent
+        Private Const SETTINGID_COPY_PARTS_TO_PARENT_User As SettingEnum = SettingEnum.CopyDocumentUsersPartsToParent
+        Private Const SETTINGID_COPY_PARTS_TO_PARENT_UserGroup As SettingEnum = SettingEnum.CopyDocumentGroupsPartsToParent
 
         ' The settings that Values.5 reads under these names, matched by the getter each one serves:
         ' the TeamViewer start parameter, the three document title templates, the send-to text and

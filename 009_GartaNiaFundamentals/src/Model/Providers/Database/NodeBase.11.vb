@@ -26,7 +26,7 @@ Partial Public Class NodeBase
             Case Enums.NodeType.VirtualNode
                 ' A virtual parent with id 84 gets no children: the result stays the empty list
                 ' made above.
-                If parentId <> 84 Then
+                If parentId <> Enums.VirtualNodeType.DailyMailRoot Then
                     result = OU_LoadVirtualLevel(parentId)
                 End If
             Case Enums.NodeType.ArchieveFolder

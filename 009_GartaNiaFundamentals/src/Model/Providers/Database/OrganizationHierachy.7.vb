@@ -78,7 +78,7 @@ Namespace Model.Providers.Database
 
                 ' FavoriteRoot nodes are told apart by parentId. Each id listed in this chain
                 ' picks its own loader, and any other id falls through to the later branches.
-                If parentType = Enums.NodeType.FavoriteRoot AndAlso parentId = 84 Then
+                If parentType = Enums.NodeType.FavoriteRoot AndAlso parentId = Enums.VirtualNodeType.DailyMailRoot Then
                     returnList.AddRange(LoadDailyMail())
 
                 ElseIf parentType = Enums.NodeType.EmployeeGoalRoot Then
@@ -96,7 +96,7 @@ Namespace Model.Providers.Database
                 ElseIf parentType = Enums.NodeType.TemplateArchiveRoot Then
                     returnList.AddRange(LoadTemplateArchieveByParent(parentId, parentType))
 
-                ElseIf parentType = Enums.NodeType.FavoriteRoot And parentId = 47 Then
+                ElseIf parentType = Enums.NodeType.FavoriteRoot And parentId = Enums.VirtualNodeType.FavouriteRoot Then
                     ' Top-level favourite folders come first. Every loader after it uses -1 with
                     ' FavoriteFolder as the parent. The append order here is the order shown
                     ' whenever no sort is applied.
@@ -127,9 +127,9 @@ Namespace Model.Providers.Database
 
 
 
-                ElseIf parentType = Enums.NodeType.FavoriteRoot And parentId = 48 Then
+                ElseIf parentType = Enums.NodeType.FavoriteRoot And parentId = Enums.VirtualNodeType.Clipboard Then
                     returnList.AddRange(LoadDocumentsByParent(parentId, parentType, 0, 0, 0, 0, False, explorerViewColumns, explorerViewFields, canViewAllBuyLink, dateFormat, timeFormat, personalizedDateColumnsCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, selectFileFields, enabledBuiltInFields, "", Enums.EmailGroupType.Undefined, 0, False, False, False, isPagingMode, explorerViewTabs, Model.FileFolder.FolderTypes.Regular, False, False))
-                ElseIf parentType = Enums.NodeType.FavoriteRoot And parentId = 71 Then
+                ElseIf parentType = Enums.NodeType.FavoriteRoot And parentId = Enums.VirtualNodeType.AlertRoot Then
                     returnList.AddRange(LoadFileAlerts())
                     returnList.AddRange(LoadDocumentAlerts())
                 ElseIf parentType = Enums.NodeType.OrganizationUnit Then
@@ -149,7 +149,7 @@ Namespace Model.Providers.Database
                     ' TemplateEdit is tested before the generic template-folder check, so it
                     ' always gets the favourite templates instead.
                     returnList.AddRange(LoadFavouriteTemplates(loadOnlyPublishedTemplates, False))
-                ElseIf TemplateBase.IsTempleteFolderType(parentType) OrElse (parentType = Enums.NodeType.FavoriteRoot And parentId = 3) Then
+                ElseIf TemplateBase.IsTempleteFolderType(parentType) OrElse (parentType = Enums.NodeType.FavoriteRoot And parentId = Enums.VirtualNodeType.TemplateRoot) Then
                     ' Only TemplateDocumentFolder honours loadOnlyPublishedTemplates; the other
                     ' template folders always pass False.
                     If parentType = Enums.NodeType.TemplateDocumentFolder Then
