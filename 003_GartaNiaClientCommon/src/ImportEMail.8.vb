@@ -110,7 +110,7 @@ Partial Public Class ImportEMail
                 ' FileId -1, where a null node stores 0.
                 If selectedNode.IsDailyMailNode Then
                     targetDocument.FileId = -1
-                    targetDocument.ParentId = 84
+                    targetDocument.ParentId = Fundamentals.Enums.VirtualNodeType.DailyMailRoot
                     targetDocument.ParentType = NodeType.DailyMailFolder
                 Else
                     ' For node types other than File, FileFolder and Document, FileId keeps

@@ -377,7 +377,7 @@ Public Class OutlookDocumentEmail
 
                 ' Under parent 84 of type EMailFolder, extensions not supported for daily mail are
                 ' refused before any file work.
-                If documentMessage.ParentId = 84 AndAlso documentMessage.ParentType = Fundamentals.Enums.NodeType.EMailFolder AndAlso Not Fundamentals.Model.Document.IsExtensionSupportedForDailyMail(attachment.Extension) Then
+                If documentMessage.ParentId = Fundamentals.Enums.VirtualNodeType.DailyMailRoot AndAlso documentMessage.ParentType = Fundamentals.Enums.NodeType.EMailFolder AndAlso Not Fundamentals.Model.Document.IsExtensionSupportedForDailyMail(attachment.Extension) Then
                     If Not String.IsNullOrEmpty(retVal) Then
                         retVal &= vbNewLine
                     End If
@@ -449,7 +449,7 @@ Public Class OutlookDocumentEmail
         Dim errorMessage As String = String.Empty
         ' A parent of id 84 of type EMailFolder accepts only extensions supported for daily mail.
         ' The check comes after the file is saved and decrypted.
-        If document.ParentId = 84 AndAlso document.ParentType = Fundamentals.Enums.NodeType.EMailFolder AndAlso Not Fundamentals.Model.Document.IsExtensionSupportedForDailyMail(attachment.Extension) Then
+        If document.ParentId = Fundamentals.Enums.VirtualNodeType.DailyMailRoot AndAlso document.ParentType = Fundamentals.Enums.NodeType.EMailFolder AndAlso Not Fundamentals.Model.Document.IsExtensionSupportedForDailyMail(attachment.Extension) Then
             If Not String.IsNullOrEmpty(errorMessage) Then
                 errorMessage &= vbNewLine
             End If
@@ -1090,7 +1090,7 @@ Public Class OutlookDocumentEmail
             Try
                 ' Title uniqueness is not enforced under parent 84 of type EMailFolder, nor when
                 ' the setting is InheritAlways.
-                If parentDocument.ParentId <> 84 OrElse parentDocument.ParentType <> Fundamentals.Enums.NodeType.EMailFolder Then
+                If parentDocument.ParentId <> Fundamentals.Enums.VirtualNodeType.DailyMailRoot OrElse parentDocument.ParentType <> Fundamentals.Enums.NodeType.EMailFolder Then
                     If Not Me.UniqueDocumentTitlesSetting = GartaNia.Fundamentals.Model.Setting.SettingDropDownItemNew.UniqueDocumentTitles_CanBeEqual Then
                         'the document rename on the server in case the uniqueness is broken.
                         CommonDocumentAction.CheckAndChangeNameIfNeeded(d, Me.UniqueDocumentTitlesSetting)
@@ -1352,7 +1352,7 @@ Public Class OutlookDocumentEmail
 
         ' Overrides the type mapping above.
         If parentNode.IsDailyMailNode Then
-            retVal.NodeId = 84
+            retVal.NodeId = Fundamentals.Enums.VirtualNodeType.DailyMailRoot
             parentNodeType = Fundamentals.Enums.NodeType.EMailFolder
         End If
         retVal.NodeType = parentNodeType
