@@ -12,7 +12,7 @@ Partial Public Class JobHandler
             Case "LoadEmailDestinationLogByEmailKey"
                 ' Each destination is kept under the name of its kind (DestinationLogFile, ...FileFolder, ...DailyMail).
                 Return ObjectAnswer({"DestinationLogFile", "DestinationLogFileFolder", "DestinationLogDailyMail"}.SelectMany(Function(kind) _Data.Records(kind)).
-                                    LastOrDefault(Function(r) CStr(r.Attribute("emailKey")) = P_(p, "emailKey")))
+                                    LastOrDefault(Function(r) CStr(r.Attribute("emailKey")) = Argument(p, "emailKey")))
         End Select
         Return Nothing
     End Function

@@ -12,7 +12,7 @@ Partial Public Class JobHandler
             Case "Load_DatabaseConnections_10611002"
                 Return ListAnswer(_Data.Records("DatabaseConnection"))
             Case "Save_DatabaseConnection_10611001"
-                Return StoreRecord(FirstObject(P_(p, "dbConnection")), "connectionId").ToString()
+                Return StoreRecord(FirstObject(Argument(p, "dbConnection")), "connectionId").ToString()
             Case "AttachmentType_LoadAll"
                 Return ListAnswer(_Data.Records("AttachmentType"))
         End Select

@@ -16,23 +16,23 @@ Partial Public Class JobHandler
     Private Function RunAddinJob(ByVal name As String, ByVal p As Dictionary(Of String, String), ByVal caller As CallContext) As String
         Select Case name
             Case "LoadCheckedOutDocuments"
-                Return ListAnswer(CheckedOutDocuments(CallerUserId(caller), P_(p, "loadTemplatesOnCheckOut") = "1", CInt(P_(p, "numberOfDocuments"))))
+                Return ListAnswer(CheckedOutDocuments(CallerUserId(caller), Argument(p, "loadTemplatesOnCheckOut") = "1", CInt(Argument(p, "numberOfDocuments"))))
             Case "WebService_Configuration_LoadConfigurationByType"
-                Return ObjectAnswer(_Data.Records("Configuration").FirstOrDefault(Function(c) CStr(c.Attribute("type")) = P_(p, "type")))
+                Return ObjectAnswer(_Data.Records("Configuration").FirstOrDefault(Function(c) CStr(c.Attribute("type")) = Argument(p, "type")))
             Case "IntegrationAutomaticFileCreationLoadAll"
                 Return ListAnswer(_Data.Records("IntegrationAutomaticFileCreation"))
             Case "JobSignerRoleTypeLoadAll"
                 Return ListAnswer(_Data.Records("SignerRoleType"))
             Case "LogUsage"
-                _Data.AddRecord(New XElement("MostRecentlyUsed", New XAttribute("userId", CallerUserId(caller)), New XAttribute("type", P_(p, "type")),
-                                             New XAttribute("recordId", P_(p, "recordId")), New XAttribute("recordString", P_(p, "recordString")),
+                _Data.AddRecord(New XElement("MostRecentlyUsed", New XAttribute("userId", CallerUserId(caller)), New XAttribute("type", Argument(p, "type")),
+                                             New XAttribute("recordId", Argument(p, "recordId")), New XAttribute("recordString", Argument(p, "recordString")),
                                              New XAttribute("used", DateTime.UtcNow.ToString("u"))))
                 Return String.Empty
             Case "GetIsDocumentDeleted"
                 ' Document.TypeDelete: NotDeleted (0) while its node stands in the tree, DeletedPermanently (2) once gone.
-                Return If(FindNode(P_(p, "documentId"), NODETYPE_DOCUMENT.ToString()) Is Nothing, "2", "0")
+                Return If(FindNode(Argument(p, "documentId"), NODETYPE_DOCUMENT.ToString()) Is Nothing, "2", "0")
             Case "SaveCheckOutInfo"
-                StartCheckOut(P_(p, "id"), P_(p, "userId"), P_(p, "checkOutPath"))
+                StartCheckOut(Argument(p, "id"), Argument(p, "userId"), Argument(p, "checkOutPath"))
                 Return String.Empty
             Case "LoadAllDocumentStatus"
                 Return ListAnswer(_Data.Records("DocumentStatus"))
@@ -40,7 +40,7 @@ Partial Public Class JobHandler
                 Return ListAnswer(_Data.Records("Field"))
             Case "GetDocumentListFromIdList"
                 ' The documents of a comma-separated id list (those attached to a mail), in its order.
-                Return ListAnswer(P_(p, "idList").Split(","c).Select(Function(id) _Data.FindRecord("Document", "id", id.Trim())).Where(Function(d) d IsNot Nothing))
+                Return ListAnswer(Argument(p, "idList").Split(","c).Select(Function(id) _Data.FindRecord("Document", "id", id.Trim())).Where(Function(d) d IsNot Nothing))
         End Select
         Return Nothing
     End Function
@@ -55,7 +55,7 @@ Partial Public Class JobHandler
     ''' DocumentEditor module (the server's AddDailyMailRootNode). Nothing for any other level.
     ''' </summary>
     Private Function AddinRootLevel(ByVal p As Dictionary(Of String, String), ByVal caller As CallContext) As IEnumerable(Of XElement)
-        If P_(p, "treeType") <> TREETYPE_OUTLOOK_ROOTS OrElse P_(p, "nodeType") <> NODETYPE_ROOT Then Return Nothing
+        If Argument(p, "treeType") <> TREETYPE_OUTLOOK_ROOTS OrElse Argument(p, "nodeType") <> NODETYPE_ROOT Then Return Nothing
         Dim level As List(Of XElement) = WithFavouriteFolders(TreeLevel(0, 0, False), p, caller).ToList()
         Dim root As XElement = level.FirstOrDefault(AddressOf IsDailyMailRoot)
         If root Is Nothing Then Return level

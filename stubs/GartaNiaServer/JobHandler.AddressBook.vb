@@ -27,13 +27,13 @@ Partial Public Class JobHandler
         Select Case name
             ' ---- the column views a list of contacts may be shown in ----
             Case "ExplorerView_LoadByType"
-                Return ListAnswer(_Data.Records("ExplorerView").Where(Function(v) CStr(v.Attribute("t")) = P_(p, "type")))
+                Return ListAnswer(_Data.Records("ExplorerView").Where(Function(v) CStr(v.Attribute("t")) = Argument(p, "type")))
             Case "ExplorerViewUserRelation_GetRelationForUserAndNode"
-                Return ObjectAnswer(_Data.Records("ExplorerViewUserRelation").FirstOrDefault(Function(r) CStr(r.Attribute("userId")) = P_(p, "userId") AndAlso
-                    CStr(r.Attribute("recordId")) = P_(p, "recordId") AndAlso CStr(r.Attribute("nodeTypeId")) = P_(p, "nodeTypeId")))
+                Return ObjectAnswer(_Data.Records("ExplorerViewUserRelation").FirstOrDefault(Function(r) CStr(r.Attribute("userId")) = Argument(p, "userId") AndAlso
+                    CStr(r.Attribute("recordId")) = Argument(p, "recordId") AndAlso CStr(r.Attribute("nodeTypeId")) = Argument(p, "nodeTypeId")))
             Case "ExplorerViewUserRelation_Save"
                 ' The user's view of a node: one relation a user and node, replaced when chosen again.
-                Dim relation As XElement = FirstObject(P_(p, "explorerViewUserRelation"))
+                Dim relation As XElement = FirstObject(Argument(p, "explorerViewUserRelation"))
                 Dim existing As XElement = _Data.Records("ExplorerViewUserRelation").FirstOrDefault(Function(r) {"userId", "recordId", "nodeTypeId"}.All(Function(a) CStr(r.Attribute(a)) = CStr(relation.Attribute(a))))
                 Dim id As Integer = If(existing Is Nothing, _Data.Records("ExplorerViewUserRelation").Count() + 1, CInt(existing.Attribute("id")))
                 relation.SetAttributeValue("id", id)
@@ -47,31 +47,31 @@ Partial Public Class JobHandler
 
             ' ---- contacts ----
             Case "Contact_LoadByContactTypeId"
-                Dim contactTypeId As String = P_(p, "contactTypeId")
-                Return ListAnswer(Contacts(P_(p, "tableId")).Where(Function(c) contactTypeId = "" OrElse CStr(c.Attribute("contactTypeId")) = contactTypeId).Select(AddressOf WithCompanyName))
+                Dim contactTypeId As String = Argument(p, "contactTypeId")
+                Return ListAnswer(Contacts(Argument(p, "tableId")).Where(Function(c) contactTypeId = "" OrElse CStr(c.Attribute("contactTypeId")) = contactTypeId).Select(AddressOf WithCompanyName))
             Case "Contact_LoadById"
-                Return ObjectAnswer(WithCompanyName(FindContact(P_(p, "contactId"))))
+                Return ObjectAnswer(WithCompanyName(FindContact(Argument(p, "contactId"))))
             Case "Contact_LoadPersonsByCompanyId"
-                Return ListAnswer(Contacts(TABLEID_PERSON).Where(Function(c) CStr(c.Attribute("parentId")) = P_(p, "companyId")).Select(AddressOf WithCompanyName))
+                Return ListAnswer(Contacts(TABLEID_PERSON).Where(Function(c) CStr(c.Attribute("parentId")) = Argument(p, "companyId")).Select(AddressOf WithCompanyName))
             Case "Contact_LoadPrimaryPersonByCompanyId"
-                Return ObjectAnswer(Contacts(TABLEID_PERSON).FirstOrDefault(Function(c) CStr(c.Attribute("parentId")) = P_(p, "companyId") AndAlso CStr(c.Attribute("isPrimary")) = "1"))
+                Return ObjectAnswer(Contacts(TABLEID_PERSON).FirstOrDefault(Function(c) CStr(c.Attribute("parentId")) = Argument(p, "companyId") AndAlso CStr(c.Attribute("isPrimary")) = "1"))
             Case "Contact_InUse"
                 ' In use while a letter mailing list holds it.
-                Return _Data.Records("LetterMailingListEntry").Any(Function(e) CStr(e.Attribute("contactId")) = P_(p, "contactId")).ToString()
+                Return _Data.Records("LetterMailingListEntry").Any(Function(e) CStr(e.Attribute("contactId")) = Argument(p, "contactId")).ToString()
             Case "Contact_Save"
-                Return SaveContact(FirstObject(P_(p, "contact")), caller)
+                Return SaveContact(FirstObject(Argument(p, "contact")), caller)
             Case "Contact_Delete"
-                Dim contact As XElement = FindContact(P_(p, "contactId"))
+                Dim contact As XElement = FindContact(Argument(p, "contactId"))
                 If contact IsNot Nothing Then DeleteContact(contact)
                 Return String.Empty
             Case "Contact_MultipleDelete"
-                For Each id As String In IdList(P_(p, "idListString"))
+                For Each id As String In IdList(Argument(p, "idListString"))
                     Dim contact As XElement = FindContact(id)
                     If contact IsNot Nothing Then DeleteContact(contact)
                 Next
                 Return String.Empty
             Case "DisableContact", "EnableContact"
-                For Each id As String In IdList(P_(p, "contactIdList"))
+                For Each id As String In IdList(Argument(p, "contactIdList"))
                     Dim contact As XElement = FindContact(id)
                     If contact IsNot Nothing Then contact.SetAttributeValue("disabled", If(name = "DisableContact", "1", "0"))
                 Next
@@ -82,25 +82,25 @@ Partial Public Class JobHandler
                 ' A contact's addresses, phones and e-mail addresses are kept in its record as Contact.ToXml
                 ' writes them; those of another record (a user's) as records of their own.
                 Dim kind As String = name.Substring(0, name.IndexOf("_"c))
-                Dim tableId As String = P_(p, "tableId")
+                Dim tableId As String = Argument(p, "tableId")
                 If tableId = TABLEID_PERSON OrElse tableId = TABLEID_COMPANY Then
-                    Dim contact As XElement = Contacts(tableId).FirstOrDefault(Function(c) CStr(c.Attribute("contactId")) = P_(p, "recordId"))
+                    Dim contact As XElement = Contacts(tableId).FirstOrDefault(Function(c) CStr(c.Attribute("contactId")) = Argument(p, "recordId"))
                     Return ListAnswer(If(contact Is Nothing, Enumerable.Empty(Of XElement)(), contact.Elements().Elements(kind)))
                 End If
-                Return ListAnswer(_Data.Records(kind).Where(Function(r) CStr(r.Attribute("tableId")) = tableId AndAlso CStr(r.Attribute("recordId")) = P_(p, "recordId")))
+                Return ListAnswer(_Data.Records(kind).Where(Function(r) CStr(r.Attribute("tableId")) = tableId AndAlso CStr(r.Attribute("recordId")) = Argument(p, "recordId")))
 
             ' ---- a person and its company ----
             Case "AttachPersonToCompany"
-                Dim person As XElement = FindContact(P_(p, "personId"))
-                If person Is Nothing OrElse FindContact(P_(p, "companyId")) Is Nothing Then Throw New ArgumentException("No such person or company.")
-                If P_(p, "isPrimary") = "1" Then ClearPrimaryPerson(P_(p, "companyId"))
-                person.SetAttributeValue("parentId", P_(p, "companyId"))
-                person.SetAttributeValue("isPrimary", If(P_(p, "isPrimary") = "1", "1", "0"))
+                Dim person As XElement = FindContact(Argument(p, "personId"))
+                If person Is Nothing OrElse FindContact(Argument(p, "companyId")) Is Nothing Then Throw New ArgumentException("No such person or company.")
+                If Argument(p, "isPrimary") = "1" Then ClearPrimaryPerson(Argument(p, "companyId"))
+                person.SetAttributeValue("parentId", Argument(p, "companyId"))
+                person.SetAttributeValue("isPrimary", If(Argument(p, "isPrimary") = "1", "1", "0"))
                 _Data.Save()
                 Return String.Empty
             Case "DeleteCompanyPersonRelation"
-                Dim person As XElement = FindContact(P_(p, "personId"))
-                If person IsNot Nothing AndAlso CStr(person.Attribute("parentId")) = P_(p, "companyId") Then
+                Dim person As XElement = FindContact(Argument(p, "personId"))
+                If person IsNot Nothing AndAlso CStr(person.Attribute("parentId")) = Argument(p, "companyId") Then
                     person.SetAttributeValue("parentId", "0")
                     person.SetAttributeValue("isPrimary", "0")
                     _Data.Save()
@@ -108,55 +108,55 @@ Partial Public Class JobHandler
                 Return String.Empty
             Case "Contact_Move"
                 ' The contact moved to another list; a company's persons with it when asked.
-                Dim contact As XElement = FindContact(P_(p, "contactId"))
-                If contact Is Nothing OrElse _Data.FindRecord("ContactType", "contactTypeId", P_(p, "contactTypeId")) Is Nothing Then Throw New ArgumentException("No such contact or list.")
-                contact.SetAttributeValue("contactTypeId", P_(p, "contactTypeId"))
-                If P_(p, "moveChildPersons") = "1" OrElse P_(p, "moveChildPersons").ToLowerInvariant() = "true" Then
-                    For Each person As XElement In Contacts(TABLEID_PERSON).Where(Function(c) CStr(c.Attribute("parentId")) = P_(p, "contactId"))
-                        person.SetAttributeValue("contactTypeId", P_(p, "contactTypeId"))
+                Dim contact As XElement = FindContact(Argument(p, "contactId"))
+                If contact Is Nothing OrElse _Data.FindRecord("ContactType", "contactTypeId", Argument(p, "contactTypeId")) Is Nothing Then Throw New ArgumentException("No such contact or list.")
+                contact.SetAttributeValue("contactTypeId", Argument(p, "contactTypeId"))
+                If Argument(p, "moveChildPersons") = "1" OrElse Argument(p, "moveChildPersons").ToLowerInvariant() = "true" Then
+                    For Each person As XElement In Contacts(TABLEID_PERSON).Where(Function(c) CStr(c.Attribute("parentId")) = Argument(p, "contactId"))
+                        person.SetAttributeValue("contactTypeId", Argument(p, "contactTypeId"))
                     Next
                 End If
                 _Data.Save()
                 Return String.Empty
             Case "EnablePrimaryContact", "DisablePrimaryContact"
-                Dim person As XElement = FindContact(P_(p, "personId"))
-                If person Is Nothing OrElse CStr(person.Attribute("parentId")) <> P_(p, "companyId") Then Return String.Empty
-                If name = "EnablePrimaryContact" Then ClearPrimaryPerson(P_(p, "companyId"))
+                Dim person As XElement = FindContact(Argument(p, "personId"))
+                If person Is Nothing OrElse CStr(person.Attribute("parentId")) <> Argument(p, "companyId") Then Return String.Empty
+                If name = "EnablePrimaryContact" Then ClearPrimaryPerson(Argument(p, "companyId"))
                 person.SetAttributeValue("isPrimary", If(name = "EnablePrimaryContact", "1", "0"))
                 _Data.Save()
                 Return String.Empty
 
             ' ---- user groups and their members ----
             Case "Group_Model_LoadById"
-                Return ObjectAnswer(_Data.FindRecord("Group", "groupId", P_(p, "groupId")))
+                Return ObjectAnswer(_Data.FindRecord("Group", "groupId", Argument(p, "groupId")))
             Case "User_LoadUsersByGroupId", "User_LoadByGroupId"
-                Return ListAnswer(_Data.Records("GroupMember").Where(Function(m) CStr(m.Attribute("groupId")) = P_(p, "groupId")).
+                Return ListAnswer(_Data.Records("GroupMember").Where(Function(m) CStr(m.Attribute("groupId")) = Argument(p, "groupId")).
                     Select(Function(m) _Data.FindUser("userId", CStr(m.Attribute("userId")))).Where(Function(u) u IsNot Nothing))
             Case "Group_CheckName"
                 ' True when no other group has the name.
-                Return (Not _Data.Records("Group").Any(Function(g) CStr(g.Attribute("groupId")) <> P_(p, "id") AndAlso String.Equals(CStr(g.Attribute("name")), P_(p, "name"), StringComparison.OrdinalIgnoreCase))).ToString()
+                Return (Not _Data.Records("Group").Any(Function(g) CStr(g.Attribute("groupId")) <> Argument(p, "id") AndAlso String.Equals(CStr(g.Attribute("name")), Argument(p, "name"), StringComparison.OrdinalIgnoreCase))).ToString()
             Case "Group_Save"
-                Dim group As XElement = FirstObject(P_(p, "group"))
+                Dim group As XElement = FirstObject(Argument(p, "group"))
                 Dim existing As XElement = _Data.FindRecord("Group", "groupId", CStr(group.Attribute("groupId")))
                 If existing Is Nothing Then
                     group.SetAttributeValue("groupId", _Data.Records("Group").Select(Function(g) CInt(g.Attribute("groupId"))).DefaultIfEmpty(0).Max() + 1)
                     _Data.AddRecord(group)
-                    If CInt(P_(p, "parentId")) > 0 Then _Data.AddRecord(New XElement("GroupRelation", New XAttribute("parentId", P_(p, "parentId")), New XAttribute("childId", CStr(group.Attribute("groupId")))))
+                    If CInt(Argument(p, "parentId")) > 0 Then _Data.AddRecord(New XElement("GroupRelation", New XAttribute("parentId", Argument(p, "parentId")), New XAttribute("childId", CStr(group.Attribute("groupId")))))
                 Else
                     existing.ReplaceWith(group)
                     _Data.Save()
                 End If
                 Return CStr(group.Attribute("groupId"))
             Case "Group_AddUser"
-                If _Data.FindRecord("Group", "groupId", P_(p, "groupId")) Is Nothing OrElse _Data.FindUser("userId", P_(p, "userId")) Is Nothing Then Return False.ToString()
-                If Not IsGroupMember(P_(p, "groupId"), P_(p, "userId")) Then _Data.AddRecord(New XElement("GroupMember", New XAttribute("groupId", P_(p, "groupId")), New XAttribute("userId", P_(p, "userId"))))
+                If _Data.FindRecord("Group", "groupId", Argument(p, "groupId")) Is Nothing OrElse _Data.FindUser("userId", Argument(p, "userId")) Is Nothing Then Return False.ToString()
+                If Not IsGroupMember(Argument(p, "groupId"), Argument(p, "userId")) Then _Data.AddRecord(New XElement("GroupMember", New XAttribute("groupId", Argument(p, "groupId")), New XAttribute("userId", Argument(p, "userId"))))
                 Return True.ToString()
             Case "Group_RemoveUser"
-                _Data.Records("GroupMember").Where(Function(m) CStr(m.Attribute("groupId")) = P_(p, "groupId") AndAlso CStr(m.Attribute("userId")) = P_(p, "userId")).ToList().ForEach(Sub(m) m.Remove())
+                _Data.Records("GroupMember").Where(Function(m) CStr(m.Attribute("groupId")) = Argument(p, "groupId") AndAlso CStr(m.Attribute("userId")) = Argument(p, "userId")).ToList().ForEach(Sub(m) m.Remove())
                 _Data.Save()
                 Return String.Empty
             Case "Group_Delete"
-                Dim id As String = P_(p, "groupId")
+                Dim id As String = Argument(p, "groupId")
                 _Data.Records("Group").Where(Function(g) CStr(g.Attribute("groupId")) = id).
                     Concat(_Data.Records("GroupMember").Where(Function(m) CStr(m.Attribute("groupId")) = id)).
                     Concat(_Data.Records("GroupRelation").Where(Function(r) CStr(r.Attribute("parentId")) = id OrElse CStr(r.Attribute("childId")) = id)).ToList().ForEach(Sub(r) r.Remove())
@@ -167,15 +167,15 @@ Partial Public Class JobHandler
                 Return ListAnswer(_Data.Records("Group"))
             Case "Group_InUse"
                 ' In use (UseStatus 1) while it has members or groups under it.
-                Return If(_Data.Records("GroupMember").Any(Function(m) CStr(m.Attribute("groupId")) = P_(p, "groupId")) OrElse
-                          _Data.Records("GroupRelation").Any(Function(r) CStr(r.Attribute("parentId")) = P_(p, "groupId")), "1", "0")
+                Return If(_Data.Records("GroupMember").Any(Function(m) CStr(m.Attribute("groupId")) = Argument(p, "groupId")) OrElse
+                          _Data.Records("GroupRelation").Any(Function(r) CStr(r.Attribute("parentId")) = Argument(p, "groupId")), "1", "0")
             Case "Group_InsertRelation"
-                If Not _Data.Records("GroupRelation").Any(Function(r) CStr(r.Attribute("parentId")) = P_(p, "parentId") AndAlso CStr(r.Attribute("childId")) = P_(p, "childId")) Then
-                    _Data.AddRecord(New XElement("GroupRelation", New XAttribute("parentId", P_(p, "parentId")), New XAttribute("childId", P_(p, "childId"))))
+                If Not _Data.Records("GroupRelation").Any(Function(r) CStr(r.Attribute("parentId")) = Argument(p, "parentId") AndAlso CStr(r.Attribute("childId")) = Argument(p, "childId")) Then
+                    _Data.AddRecord(New XElement("GroupRelation", New XAttribute("parentId", Argument(p, "parentId")), New XAttribute("childId", Argument(p, "childId"))))
                 End If
                 Return String.Empty
             Case "Group_DeleteRelation"
-                _Data.Records("GroupRelation").Where(Function(r) CStr(r.Attribute("parentId")) = P_(p, "parentId") AndAlso CStr(r.Attribute("childId")) = P_(p, "childId")).ToList().ForEach(Sub(r) r.Remove())
+                _Data.Records("GroupRelation").Where(Function(r) CStr(r.Attribute("parentId")) = Argument(p, "parentId") AndAlso CStr(r.Attribute("childId")) = Argument(p, "childId")).ToList().ForEach(Sub(r) r.Remove())
                 _Data.Save()
                 Return String.Empty
 
@@ -183,15 +183,15 @@ Partial Public Class JobHandler
             Case "LetterMailingList_LoadByUserId"
                 Return ListAnswer(UserLetterMailingLists(p))
             Case "LetterMailingList_LoadById"
-                Return ObjectAnswer(_Data.FindRecord("LetterMailingList", "letterMailingListId", P_(p, "id")))
+                Return ObjectAnswer(_Data.FindRecord("LetterMailingList", "letterMailingListId", Argument(p, "id")))
             Case "LetterMailingList_CheckName"
                 ' True when no other list has the name.
-                Return (Not _Data.Records("LetterMailingList").Any(Function(l) CStr(l.Attribute("letterMailingListId")) <> P_(p, "id") AndAlso String.Equals(CStr(l.Attribute("name")), P_(p, "name"), StringComparison.OrdinalIgnoreCase))).ToString()
+                Return (Not _Data.Records("LetterMailingList").Any(Function(l) CStr(l.Attribute("letterMailingListId")) <> Argument(p, "id") AndAlso String.Equals(CStr(l.Attribute("name")), Argument(p, "name"), StringComparison.OrdinalIgnoreCase))).ToString()
             Case "LetterMailingList_InUse"
                 ' In use (UseStatus 1) while it holds entries.
-                Return If(LetterMailingListEntries(P_(p, "id")).Any(), "1", "0")
+                Return If(LetterMailingListEntries(Argument(p, "id")).Any(), "1", "0")
             Case "LetterMailingList_Save"
-                Dim list As XElement = FirstObject(P_(p, "letterMailingList"))
+                Dim list As XElement = FirstObject(Argument(p, "letterMailingList"))
                 Dim existing As XElement = _Data.FindRecord("LetterMailingList", "letterMailingListId", CStr(list.Attribute("letterMailingListId")))
                 If existing Is Nothing Then
                     list.SetAttributeValue("letterMailingListId", _Data.Records("LetterMailingList").Select(Function(l) CInt(l.Attribute("letterMailingListId"))).DefaultIfEmpty(0).Max() + 1)
@@ -202,16 +202,16 @@ Partial Public Class JobHandler
                 End If
                 Return CStr(list.Attribute("letterMailingListId"))
             Case "LetterMailingList_Delete"
-                Dim id As String = P_(p, "letterMailingListId")
+                Dim id As String = Argument(p, "letterMailingListId")
                 _Data.Records("LetterMailingList").Where(Function(l) CStr(l.Attribute("letterMailingListId")) = id).Concat(LetterMailingListEntries(id)).ToList().ForEach(Sub(r) r.Remove())
                 _Data.Save()
                 Return String.Empty
             Case "LoadLetterMailingListEntryByLetterMailingListId"
-                Return ListAnswer(LetterMailingListEntries(P_(p, "letterMailingListId")))
+                Return ListAnswer(LetterMailingListEntries(Argument(p, "letterMailingListId")))
             Case "LoadLetterMailingListEntryById"
-                Return ObjectAnswer(_Data.FindRecord("LetterMailingListEntry", "letterMailingListEntryId", P_(p, "id")))
+                Return ObjectAnswer(_Data.FindRecord("LetterMailingListEntry", "letterMailingListEntryId", Argument(p, "id")))
             Case "DeleteLetterMailingListEntry"
-                _Data.Records("LetterMailingListEntry").Where(Function(e) CStr(e.Attribute("letterMailingListEntryId")) = P_(p, "letterMailingListEntryId")).ToList().ForEach(Sub(e) e.Remove())
+                _Data.Records("LetterMailingListEntry").Where(Function(e) CStr(e.Attribute("letterMailingListEntryId")) = Argument(p, "letterMailingListEntryId")).ToList().ForEach(Sub(e) e.Remove())
                 _Data.Save()
                 Return String.Empty
         End Select
@@ -228,9 +228,9 @@ Partial Public Class JobHandler
     ''' search criteria); Nothing when the level asked is not one of the address book's.
     ''' </summary>
     Private Function AddressBookTreeLevel(ByVal p As Dictionary(Of String, String)) As IEnumerable(Of XElement)
-        Dim parentId As String = P_(p, "parentId")
-        Dim parentType As String = P_(p, "parentType")
-        Select Case P_(p, "nodeType")
+        Dim parentId As String = Argument(p, "parentId")
+        Dim parentType As String = Argument(p, "parentType")
+        Select Case Argument(p, "nodeType")
             Case NODETYPE_CONTACTTYPEITEM
                 Return _Data.Records("ContactType").Select(Function(t) New XElement("ContactTypeItemNode",
                     New XAttribute("id", CStr(t.Attribute("contactTypeId"))), New XAttribute("name", CStr(t.Attribute("description"))),

@@ -21,55 +21,55 @@ Partial Public Class JobHandler
     Private Function RunAdministrationJob(ByVal name As String, ByVal p As Dictionary(Of String, String), ByVal caller As CallContext) As String
         Select Case name
             Case "User_Save"
-                Return _Data.SaveUser(FirstObject(P_(p, "user"))).ToString()
+                Return _Data.SaveUser(FirstObject(Argument(p, "user"))).ToString()
             Case "OrganizationalUnitLoadLevel"
-                Return ListAnswer(_Data.Records("OrganizationalUnit").Where(Function(r) CStr(r.Attribute("parentId")) = P_(p, "parentId")))
+                Return ListAnswer(_Data.Records("OrganizationalUnit").Where(Function(r) CStr(r.Attribute("parentId")) = Argument(p, "parentId")))
             Case "OrganizationalUnitSave"
-                Return SaveOrganizationalUnit(FirstObject(P_(p, "organizationalUnit"))).ToString()
+                Return SaveOrganizationalUnit(FirstObject(Argument(p, "organizationalUnit"))).ToString()
             Case "DocumentType_Save"
-                Return StoreRecord(FirstObject(P_(p, "documentType")), "documentTypeId").ToString()
+                Return StoreRecord(FirstObject(Argument(p, "documentType")), "documentTypeId").ToString()
             Case "Currency_Command_LoadAll"
                 Return ListAnswer(_Data.Records("Currency"))
             Case "Currency_Command_Save"
-                Return StoreRecord(FirstObject(P_(p, "currency")), "currencyId").ToString()
+                Return StoreRecord(FirstObject(Argument(p, "currency")), "currencyId").ToString()
             Case "LocalizationLabelSaveAllManualLabel"
-                SaveLabel(FirstObject(P_(p, "label")))
+                SaveLabel(FirstObject(Argument(p, "label")))
                 Return String.Empty
             Case "LocalizationLabelSaveByAlias"
-                Dim label As XElement = _Data.FindRecord("Label", "alias", P_(p, "labelAlias"))
+                Dim label As XElement = _Data.FindRecord("Label", "alias", Argument(p, "labelAlias"))
                 If label Is Nothing Then
-                    _Data.AddRecord(New XElement("Label", New XAttribute("alias", P_(p, "labelAlias")), New XAttribute("typeLabel", P_(p, "typeLabel"))))
+                    _Data.AddRecord(New XElement("Label", New XAttribute("alias", Argument(p, "labelAlias")), New XAttribute("typeLabel", Argument(p, "typeLabel"))))
                 Else
-                    label.SetAttributeValue("typeLabel", P_(p, "typeLabel"))
+                    label.SetAttributeValue("typeLabel", Argument(p, "typeLabel"))
                     _Data.Save()
                 End If
                 Return String.Empty
             Case "UserDefinedMenu_LoadByType"
-                Return ListAnswer(_Data.Records("UserDefinedMenu").Where(Function(r) CStr(r.Attribute("type")) = P_(p, "type")))
+                Return ListAnswer(_Data.Records("UserDefinedMenu").Where(Function(r) CStr(r.Attribute("type")) = Argument(p, "type")))
             Case "UserDefinedMenu_Save"
-                Return StoreRecord(FirstObject(P_(p, "userDefinedMenu")), "menuid").ToString()
+                Return StoreRecord(FirstObject(Argument(p, "userDefinedMenu")), "menuid").ToString()
             Case "LoadAllReports"
                 Return ListAnswer(_Data.Records("Report"))
             Case "SaveReport"
-                Return StoreRecord(FirstObject(P_(p, "report")), "reportId").ToString()
+                Return StoreRecord(FirstObject(Argument(p, "report")), "reportId").ToString()
             Case "WebHook_Save"
-                Return StoreRecord(FirstObject(P_(p, "webhook")), "webHookId").ToString()
+                Return StoreRecord(FirstObject(Argument(p, "webhook")), "webHookId").ToString()
             Case "APIApplication_Save"
-                Dim application As XElement = FirstObject(P_(p, "apiApplication"))
+                Dim application As XElement = FirstObject(Argument(p, "apiApplication"))
                 ' The server gives a new application its key.
                 If String.IsNullOrEmpty(CStr(application.Attribute("apiKey"))) Then application.SetAttributeValue("apiKey", Guid.NewGuid().ToString("N"))
                 Return StoreRecord(application, "Id").ToString()
             Case "LoadAllCaseArchiveMappings"
                 Return ListAnswer(_Data.Records("CaseArchiveMapping"))
             Case "SaveCaseArchiveMapping"
-                Return StoreRecord(FirstObject(P_(p, "caseArchiveMapping")), "id").ToString()
+                Return StoreRecord(FirstObject(Argument(p, "caseArchiveMapping")), "id").ToString()
             Case "SearchCriteria_Save"
-                Return StoreRecord(FirstObject(P_(p, "searchCriteria")), "searchCriteriaId").ToString()
+                Return StoreRecord(FirstObject(Argument(p, "searchCriteria")), "searchCriteriaId").ToString()
             Case "UserMobile_LoadAll"
                 ' The devices whose session has not expired.
                 Return ListAnswer(_Data.Records("UserMobile").Where(Function(r) DateTime.Parse(CStr(r.Attribute("expire"))).ToUniversalTime() > DateTime.UtcNow))
             Case "UserMobile_Expire"
-                Dim device As XElement = _Data.FindRecord("UserMobile", "userMobileId", P_(p, "userMobileId"))
+                Dim device As XElement = _Data.FindRecord("UserMobile", "userMobileId", Argument(p, "userMobileId"))
                 If device IsNot Nothing Then
                     device.SetAttributeValue("expire", DateTime.UtcNow.ToString("u"))
                     _Data.Save()
@@ -78,30 +78,30 @@ Partial Public Class JobHandler
             Case "LoadLog"
                 Return ListAnswer(_Data.Records("LogEntry"))
             Case "SaveLog"
-                Return StoreRecord(FirstObject(P_(p, "logEntry")), "logEntryId").ToString()
+                Return StoreRecord(FirstObject(Argument(p, "logEntry")), "logEntryId").ToString()
             Case "Log_Search_LoadLog"
                 Return ListAnswer(_Data.Records("SearchLogItem"))
             Case "PermissionLogLoadPermissionLog"
                 Return ListAnswer(_Data.Records("PermissionLogEntry"))
             Case "EmailAddress_Model_SaveList"
                 ' The record's addresses become those of the list (each new one under the next free id).
-                For Each old As XElement In _Data.Records("EmailAddress").Where(Function(r) CStr(r.Attribute("tableId")) = P_(p, "parentType") AndAlso CStr(r.Attribute("recordId")) = P_(p, "parentId")).ToList()
+                For Each old As XElement In _Data.Records("EmailAddress").Where(Function(r) CStr(r.Attribute("tableId")) = Argument(p, "parentType") AndAlso CStr(r.Attribute("recordId")) = Argument(p, "parentId")).ToList()
                     old.Remove()
                 Next
-                For Each address As XElement In XElement.Parse(P_(p, "list")).Descendants("EmailAddress").ToList()
-                    address.SetAttributeValue("tableId", P_(p, "parentType"))
-                    address.SetAttributeValue("recordId", P_(p, "parentId"))
+                For Each address As XElement In XElement.Parse(Argument(p, "list")).Descendants("EmailAddress").ToList()
+                    address.SetAttributeValue("tableId", Argument(p, "parentType"))
+                    address.SetAttributeValue("recordId", Argument(p, "parentId"))
                     StoreRecord(New XElement(address), "emailAddressId")
                 Next
                 _Data.Save()
                 Return String.Empty
             Case "LoadLinkedPictureByRecordId"
-                Return ObjectAnswer(LinkedPictureOf(P_(p, "tableId"), P_(p, "recordId")))
+                Return ObjectAnswer(LinkedPictureOf(Argument(p, "tableId"), Argument(p, "recordId")))
             Case "SaveLinkedPicture"
-                Return StoreRecord(FirstObject(P_(p, "linkedPicture")), "linkedPictureId").ToString()
+                Return StoreRecord(FirstObject(Argument(p, "linkedPicture")), "linkedPictureId").ToString()
             Case "SaveThumbLinkedPicture"
                 ' The thumbnail (and the area it was cut from) of the picture with that id.
-                Dim thumb As XElement = FirstObject(P_(p, "linkedPicture"))
+                Dim thumb As XElement = FirstObject(Argument(p, "linkedPicture"))
                 Dim picture As XElement = _Data.FindRecord("LinkedPicture", "linkedPictureId", CStr(thumb.Attribute("linkedPictureId")))
                 If picture Is Nothing Then Return "0"
                 For Each attribute As String In {"thumbPicture", "thumbLeft", "thumbTop", "thumbWidth", "thumbHeight"}
@@ -110,26 +110,26 @@ Partial Public Class JobHandler
                 _Data.Save()
                 Return CStr(picture.Attribute("linkedPictureId"))
             Case "DeleteLinkedPictureByRecordId"
-                Dim picture As XElement = LinkedPictureOf(P_(p, "tableId"), P_(p, "recordId"))
+                Dim picture As XElement = LinkedPictureOf(Argument(p, "tableId"), Argument(p, "recordId"))
                 If picture IsNot Nothing Then
                     picture.Remove()
                     _Data.Save()
                 End If
                 Return String.Empty
             Case "TemplateFolder_Save"
-                Return SaveTemplateFolder(FirstObject(P_(p, "templateFolder"))).ToString()
+                Return SaveTemplateFolder(FirstObject(Argument(p, "templateFolder"))).ToString()
             Case "TemplateFolder_LoadById"
-                Return ObjectAnswer(_Data.FindRecord("TemplateFolder", "id", P_(p, "templateFolderId")))
+                Return ObjectAnswer(_Data.FindRecord("TemplateFolder", "id", Argument(p, "templateFolderId")))
             Case "Save_PreferencesPerUser"
                 ' Preferences of every type are kept as UserPreferences records (as the loading jobs read them).
-                Dim preference As XElement = FirstObject(P_(p, "preference"))
+                Dim preference As XElement = FirstObject(Argument(p, "preference"))
                 preference.Name = "UserPreferences"
                 Return StoreRecord(preference, "id").ToString()
             Case "LoadDtSearchNoiseListAll"
                 Return ListAnswer(_Data.Records("DtSearchNoiseList"))
             Case "SaveDtSearchNoiseList"
                 ' A table has one list: the one saved takes the place of the table's list.
-                Dim noiseList As XElement = FirstObject(P_(p, "dtSearchNoiseList"))
+                Dim noiseList As XElement = FirstObject(Argument(p, "dtSearchNoiseList"))
                 Dim existing As XElement = _Data.FindRecord("DtSearchNoiseList", "tableId", CStr(noiseList.Attribute("tableId")))
                 If existing Is Nothing Then
                     _Data.AddRecord(noiseList)
@@ -141,7 +141,7 @@ Partial Public Class JobHandler
             Case "LoadAllPropertyChangeRule"
                 Return ListAnswer(_Data.Records("PropertyChangeRule"))
             Case "Save_PropertyChangeRule"
-                Dim rule As XElement = FirstObject(P_(p, "propertyChangeRule"))
+                Dim rule As XElement = FirstObject(Argument(p, "propertyChangeRule"))
                 rule.SetAttributeValue("lastEdited", DateTime.UtcNow.ToString("u"))
                 rule.SetAttributeValue("lastEditedBy", CallerUserId(caller))
                 Return StoreRecord(rule, "propertyChangeRuleId").ToString()

@@ -13,11 +13,11 @@ Partial Public Class JobHandler
     Private Function RunCommandLineJob(ByVal name As String, ByVal p As Dictionary(Of String, String), ByVal caller As CallContext) As String
         Select Case name
             Case "LoadDocumentsByNumber"
-                Return ObjectAnswer(_Data.Records("Document").FirstOrDefault(Function(d) String.Equals(CStr(d.Attribute("number")), P_(p, "number").Trim(), StringComparison.OrdinalIgnoreCase)))
+                Return ObjectAnswer(_Data.Records("Document").FirstOrDefault(Function(d) String.Equals(CStr(d.Attribute("number")), Argument(p, "number").Trim(), StringComparison.OrdinalIgnoreCase)))
             Case "LoadFilesByRegardingIdentity"
-                Return ListAnswer(_Data.Records("File").Where(Function(f) CStr(f.Attribute("identityValue")) = P_(p, "identity")))
+                Return ListAnswer(_Data.Records("File").Where(Function(f) CStr(f.Attribute("identityValue")) = Argument(p, "identity")))
             Case "User_Authenticate"
-                Return CInt(AdministratorLogon(P_(p, "adminPwd"), P_(p, "oldAdminPwd"), P_(p, "firstTimeLogon") = "1")).ToString()
+                Return CInt(AdministratorLogon(Argument(p, "adminPwd"), Argument(p, "oldAdminPwd"), Argument(p, "firstTimeLogon") = "1")).ToString()
         End Select
         Return Nothing
     End Function

@@ -51,7 +51,7 @@ Partial Public Class JobHandler
     ''' type): the daily mail's documents; Nothing for any other level.
     ''' </summary>
     Private Function DailyMailTreeLevel(ByVal p As Dictionary(Of String, String)) As IEnumerable(Of XElement)
-        If P_(p, "parentId") <> VIRTUALNODE_DAILYMAIL OrElse P_(p, "parentType") <> NODETYPE_VIRTUALNODE Then Return Nothing
+        If Argument(p, "parentId") <> VIRTUALNODE_DAILYMAIL OrElse Argument(p, "parentType") <> NODETYPE_VIRTUALNODE Then Return Nothing
         Return DailyMailDocuments().Select(Function(n) WithHasChildren(n, True)).ToList()
     End Function
 

@@ -10,8 +10,8 @@ Partial Public Class JobHandler
     Private Function RunDailyMailOpenJob(ByVal name As String, ByVal p As Dictionary(Of String, String)) As String
         Select Case name
             Case "CanViewDailyMailDocument"
-                Dim document As XElement = _Data.FindRecord("Document", "id", P_(p, "documentid"))
-                Return (HasModule(GartaNia.Fundamentals.Model.License.LicenseType.DailyMail) AndAlso _Data.FindUser("userId", P_(p, "userId")) IsNot Nothing AndAlso
+                Dim document As XElement = _Data.FindRecord("Document", "id", Argument(p, "documentid"))
+                Return (HasModule(GartaNia.Fundamentals.Model.License.LicenseType.DailyMail) AndAlso _Data.FindUser("userId", Argument(p, "userId")) IsNot Nothing AndAlso
                         document IsNot Nothing AndAlso CStr(document.Attribute("deleted")) <> "1" AndAlso
                         DailyMailDocuments().Any(Function(n) CStr(n.Attribute("id")) = CStr(document.Attribute("id")))).ToString()
         End Select

@@ -14,42 +14,42 @@ Partial Public Class JobHandler
     Private Function RunDocumentJob(ByVal name As String, ByVal p As Dictionary(Of String, String), ByVal caller As CallContext) As String
         Select Case name
             Case "Save"
-                Return SaveFile(FirstObject(P_(p, "file")), caller).ToString()
+                Return SaveFile(FirstObject(Argument(p, "file")), caller).ToString()
             Case "FileFolder_Save"
-                Return SaveFileFolder(FirstObject(P_(p, "fileFolder")), caller).ToString()
+                Return SaveFileFolder(FirstObject(Argument(p, "fileFolder")), caller).ToString()
             Case "CreateDocumentFromUploadFileServer"
                 ' A document from a file uploaded before (or read by the server), as an import makes it.
-                Return CreateImportedDocument(FirstObject(P_(p, "document")), P_(p, "uploadFileName"), caller)
+                Return CreateImportedDocument(FirstObject(Argument(p, "document")), Argument(p, "uploadFileName"), caller)
             Case "ServerCacheDocumentSave"
-                Return SaveDocument(FirstObject(P_(p, "document")), caller).ToString()
+                Return SaveDocument(FirstObject(Argument(p, "document")), caller).ToString()
             Case "ShowActive"
-                Return ObjectAnswer(ShowActiveVersion(P_(p, "id"), caller))
+                Return ObjectAnswer(ShowActiveVersion(Argument(p, "id"), caller))
             Case "DocumentVersion_LoadActive"
-                Return ObjectAnswer(Versions(P_(p, "documentId")).LastOrDefault(Function(v) CStr(v.Attribute("active")) = "1"))
+                Return ObjectAnswer(Versions(Argument(p, "documentId")).LastOrDefault(Function(v) CStr(v.Attribute("active")) = "1"))
             Case "DocumentVersion_LoadAll"
-                Return ListAnswer(Versions(P_(p, "documentId")))
+                Return ListAnswer(Versions(Argument(p, "documentId")))
             Case "DoCheckOut"
-                Return CheckOutDocument(P_(p, "id"), caller)
+                Return CheckOutDocument(Argument(p, "id"), caller)
             Case "ServerDoCheckIn"
                 Return CheckInDocument(p, caller)
             Case "UndoCheckOut"
                 ' The caller's own check-out ends; the versions stay as they were.
-                SetCheckOut(P_(p, "id"), "0")
+                SetCheckOut(Argument(p, "id"), "0")
                 Return String.Empty
             Case "LoadByIdNumberSeries"
-                Return ObjectAnswer(_Data.FindRecord("NumberSeries", "numberSeriesId", P_(p, "numberSeriesId")))
+                Return ObjectAnswer(_Data.FindRecord("NumberSeries", "numberSeriesId", Argument(p, "numberSeriesId")))
             Case "FileFolder_LoadById"
-                Return ObjectAnswer(_Data.FindRecord("FileFolder", "id", P_(p, "id")))
+                Return ObjectAnswer(_Data.FindRecord("FileFolder", "id", Argument(p, "id")))
             Case "DeleteDocument"
-                Return DeleteDocument(P_(p, "id"), caller).ToString()
+                Return DeleteDocument(Argument(p, "id"), caller).ToString()
             Case "WebServiceRestoreDocument"
-                Return RestoreDocument(P_(p, "documentId")).ToString()
+                Return RestoreDocument(Argument(p, "documentId")).ToString()
             Case "FileFolder_InUse"
                 ' Whether a document in the folder (or its sub folders) is checked out.
-                Return InUse(P_(p, "fileFolderId"), NODETYPE_FILEFOLDER.ToString()).ToString()
+                Return InUse(Argument(p, "fileFolderId"), NODETYPE_FILEFOLDER.ToString()).ToString()
             Case "IsFileCheckOut"
                 ' The same of a file (File.InUse).
-                Return InUse(P_(p, "fileId"), NODETYPE_FILE.ToString()).ToString()
+                Return InUse(Argument(p, "fileId"), NODETYPE_FILE.ToString()).ToString()
         End Select
         Return Nothing
     End Function
@@ -255,7 +255,7 @@ Partial Public Class JobHandler
     ''' "versionId|messages".
     ''' </summary>
     Private Function CheckInDocument(ByVal p As Dictionary(Of String, String), ByVal caller As CallContext) As String
-        Dim id As String = P_(p, "id")
+        Dim id As String = Argument(p, "id")
         Dim record As XElement = DocumentRecord(id)
         Dim userId As String = CallerUserId(caller)
         If If(CStr(record.Attribute("checkOutToId")), "0") <> userId Then
@@ -268,7 +268,7 @@ Partial Public Class JobHandler
         Dim latest As XElement = all.LastOrDefault()
         Dim major As Integer = If(latest Is Nothing, 0, CInt(latest.Attribute("majorVersion")))
         Dim minor As Integer = If(latest Is Nothing, 0, CInt(latest.Attribute("minorVersion")))
-        If P_(p, "actionType") = "1" Then
+        If Argument(p, "actionType") = "1" Then
             major += 1
             minor = 0
         Else
@@ -284,7 +284,7 @@ Partial Public Class JobHandler
                                        New XAttribute("created", DateTime.UtcNow.ToString("u")), New XAttribute("createdBy", userId),
                                        New XAttribute("createdByName", If(user Is Nothing, "", user.Attribute("account").Value)),
                                        New XAttribute("documentId", id), New XAttribute("majorVersion", major), New XAttribute("minorVersion", minor),
-                                       New XAttribute("active", 1), New XAttribute("activeDraft", If(P_(p, "actionType") = "1", 0, 1)), New XAttribute("description", P_(p, "comment")),
+                                       New XAttribute("active", 1), New XAttribute("activeDraft", If(Argument(p, "actionType") = "1", 0, 1)), New XAttribute("description", Argument(p, "comment")),
                                        New XAttribute("fileSize", content.Attribute("size").Value), New XAttribute("contentPath", contentPath))
         _Data.AddRecord(newVersion)
         Dim node As XElement = DocumentNode(id)
@@ -294,7 +294,7 @@ Partial Public Class JobHandler
             node.SetAttributeValue("fileSize", content.Attribute("size").Value)
         End If
         Stamp(record, caller, False)
-        If P_(p, "keepDocumentCheckedOut") <> "1" AndAlso P_(p, "keepDocumentCheckedOut").ToLowerInvariant() <> "true" Then SetCheckOut(id, "0") Else _Data.Save()
+        If Argument(p, "keepDocumentCheckedOut") <> "1" AndAlso Argument(p, "keepDocumentCheckedOut").ToLowerInvariant() <> "true" Then SetCheckOut(id, "0") Else _Data.Save()
         Return versionId.ToString() & "|"
     End Function
 

@@ -17,7 +17,7 @@ Partial Public Class JobHandler
                 Return ListAnswer(_Data.FindUsers())
             Case "LoadThumbLinkedPictureByRecordId"
                 Return ObjectAnswer(_Data.Records("LinkedPicture").FirstOrDefault(
-                    Function(r) CStr(r.Attribute("tableId")) = P_(p, "tableId") AndAlso CStr(r.Attribute("recordId")) = P_(p, "recordId")))
+                    Function(r) CStr(r.Attribute("tableId")) = Argument(p, "tableId") AndAlso CStr(r.Attribute("recordId")) = Argument(p, "recordId")))
             Case "Load_DigitalPostSenderSystems_10716001"
                 Return ListAnswer(_Data.Records("DigitalPostSenderSystem"))
             Case "Feature_LoadShownFeatures"
@@ -25,7 +25,7 @@ Partial Public Class JobHandler
                 Return New XElement("list", _Data.Records("ShownFeature").Where(Function(r) CStr(r.Attribute("account")) = caller.UserName).
                     Select(Function(r) New XElement("Int32", CStr(r.Attribute("feature"))))).ToString(SaveOptions.DisableFormatting)
             Case "Feature_MarkFeatureShown"
-                _Data.AddRecord(New XElement("ShownFeature", New XAttribute("account", caller.UserName), New XAttribute("feature", P_(p, "feature"))))
+                _Data.AddRecord(New XElement("ShownFeature", New XAttribute("account", caller.UserName), New XAttribute("feature", Argument(p, "feature"))))
                 Return String.Empty
             Case "AlertGetAlerts", "Alert_GetActiveDesktopAlertsCount"
                 ' The number of the user's alerts that have fired and are not read yet (those shown
@@ -40,17 +40,17 @@ Partial Public Class JobHandler
                     OrderByDescending(Function(r) CStr(r.Attribute("used"))).ToList()
                 Dim isDocument As Func(Of XElement, Boolean) = Function(r) CStr(r.Attribute("nodeType")) = NODETYPE_DOCUMENT.ToString()
                 Dim files As Integer = If(p.ContainsKey("numberOfFiles"), CInt(p("numberOfFiles")), 0)
-                Return ListAnswer(used.Where(isDocument).Take(CInt(P_(p, "numberOfDocuments"))).Concat(used.Where(Function(r) Not isDocument(r)).Take(files)))
+                Return ListAnswer(used.Where(isDocument).Take(CInt(Argument(p, "numberOfDocuments"))).Concat(used.Where(Function(r) Not isDocument(r)).Take(files)))
             Case "UserDefinedMenu_LoadGlobalMenu"
                 Return ObjectAnswer(_Data.Records("UserDefinedMenu").FirstOrDefault(Function(r) CStr(r.Attribute("isGlobal")) = "1"))
             Case "UserDefinedMenu_LoadByTypeIdAndType"
                 ' The user-defined menu of a kind of node (and its type, e.g. a document type) in a style.
-                Return ObjectAnswer(_Data.Records("UserDefinedMenu").FirstOrDefault(Function(r) CStr(r.Attribute("typeId")) = P_(p, "typeId") AndAlso
-                    CStr(r.Attribute("nodeType")) = P_(p, "nodeType") AndAlso CStr(r.Attribute("menuStyle")) = P_(p, "menuStyle")))
+                Return ObjectAnswer(_Data.Records("UserDefinedMenu").FirstOrDefault(Function(r) CStr(r.Attribute("typeId")) = Argument(p, "typeId") AndAlso
+                    CStr(r.Attribute("nodeType")) = Argument(p, "nodeType") AndAlso CStr(r.Attribute("menuStyle")) = Argument(p, "menuStyle")))
             Case "SearchCriteria_LoadByType"
-                Return ListAnswer(_Data.Records("SearchCriteria").Where(Function(r) CStr(r.Attribute("searchCriteriaType")) = P_(p, "searchCriteriaType")))
+                Return ListAnswer(_Data.Records("SearchCriteria").Where(Function(r) CStr(r.Attribute("searchCriteriaType")) = Argument(p, "searchCriteriaType")))
             Case "LoadAllByUserId"
-                Return DictionaryOfLists(_Data.Records("UserPreferences").Where(Function(r) CStr(r.Attribute("userId")) = P_(p, "userId")), "type", "UserPreferencesEnum")
+                Return DictionaryOfLists(_Data.Records("UserPreferences").Where(Function(r) CStr(r.Attribute("userId")) = Argument(p, "userId")), "type", "UserPreferencesEnum")
             Case "CustomSendTo_Command_LoadAllByCurrentUserId"
                 Dim user As XElement = _Data.FindUser("account", caller.UserName)
                 Return DictionaryOfLists(_Data.Records("CustomSendTo").Where(Function(r) user IsNot Nothing AndAlso CStr(r.Attribute("userId")) = CStr(user.Attribute("userId"))), "itemType", "ItemType")

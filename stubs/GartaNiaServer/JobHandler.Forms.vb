@@ -15,49 +15,49 @@ Partial Public Class JobHandler
     Private Function RunFormsJob(ByVal name As String, ByVal p As Dictionary(Of String, String), ByVal caller As CallContext) As String
         Select Case name
             Case "MetaForm_FormLoadByParentId"
-                Return ListAnswer(_Data.Records("Form").Where(Function(r) CStr(r.Attribute("parentId")) = P_(p, "parentId")).
+                Return ListAnswer(_Data.Records("Form").Where(Function(r) CStr(r.Attribute("parentId")) = Argument(p, "parentId")).
                                   OrderBy(Function(r) CStr(r.Attribute("name")), StringComparer.CurrentCultureIgnoreCase))
             Case "MetaForm_FieldLoadByType"
-                Return ListAnswer(_Data.Records("Field").Where(Function(r) CStr(r.Attribute("type")) = P_(p, "type")))
+                Return ListAnswer(_Data.Records("Field").Where(Function(r) CStr(r.Attribute("type")) = Argument(p, "type")))
             Case "MetaForm_InUse"
                 ' In use: data filled in on the form is kept.
-                Return _Data.Records("FormData").Any(Function(r) CStr(r.Attribute("formId")) = P_(p, "formId")).ToString()
+                Return _Data.Records("FormData").Any(Function(r) CStr(r.Attribute("formId")) = Argument(p, "formId")).ToString()
             Case "FormFolder_Save"
-                Return SaveFormFolder(FirstObject(P_(p, "formFolder")), caller).ToString()
+                Return SaveFormFolder(FirstObject(Argument(p, "formFolder")), caller).ToString()
             Case "MetaForm_FormLoadByTypeWithTitle"
-                Return ListAnswer(_Data.Records("Form").Where(Function(r) CStr(r.Attribute("type")) = P_(p, "type")).
+                Return ListAnswer(_Data.Records("Form").Where(Function(r) CStr(r.Attribute("type")) = Argument(p, "type")).
                                   OrderBy(Function(r) CStr(r.Attribute("label")), StringComparer.CurrentCultureIgnoreCase))
             Case "MetaForm_FormLoadByFormId"
-                Return ObjectAnswer(_Data.FindRecord("Form", "id", P_(p, "id")))
+                Return ObjectAnswer(_Data.FindRecord("Form", "id", Argument(p, "id")))
             Case "MetaForm_FieldLoadFieldsByFormId"
                 ' The fields a form's design places, in their order on the form.
-                Return ListAnswer(_Data.Records("Field").Where(Function(r) CStr(r.Attribute("formId")) = P_(p, "id")))
+                Return ListAnswer(_Data.Records("Field").Where(Function(r) CStr(r.Attribute("formId")) = Argument(p, "id")))
             Case "FormData_Save"
-                Dim formData As XElement = FirstObject(P_(p, "formData"))
+                Dim formData As XElement = FirstObject(Argument(p, "formData"))
                 Stamp(formData, caller, CInt(If(CStr(formData.Attribute("formDataId")), "0")) <= 0)
                 Return StoreRecord(formData, "formDataId").ToString()
             Case "FormDataLoad"
-                Return ObjectAnswer(_Data.FindRecord("FormData", "formDataId", P_(p, "formDataId")))
+                Return ObjectAnswer(_Data.FindRecord("FormData", "formDataId", Argument(p, "formDataId")))
             Case "Designer_Model_DeleteForm"
-                _Data.FindRecord("Form", "id", P_(p, "FormId")).Remove()
+                _Data.FindRecord("Form", "id", Argument(p, "FormId")).Remove()
                 _Data.Save()
                 Return String.Empty
             Case "MetaForm_SetFormAsDefault"
                 ' The one default form of its type and kind.
-                For Each record As XElement In _Data.Records("Form").Where(Function(f) CStr(f.Attribute("type")) = P_(p, "type") AndAlso CStr(f.Attribute("formKind")) = P_(p, "formKind"))
-                    record.SetAttributeValue("isDefault", If(CStr(record.Attribute("id")) = P_(p, "formId"), "1", "0"))
+                For Each record As XElement In _Data.Records("Form").Where(Function(f) CStr(f.Attribute("type")) = Argument(p, "type") AndAlso CStr(f.Attribute("formKind")) = Argument(p, "formKind"))
+                    record.SetAttributeValue("isDefault", If(CStr(record.Attribute("id")) = Argument(p, "formId"), "1", "0"))
                 Next
                 _Data.Save()
                 Return String.Empty
             Case "FormFolderLoad"
-                Return ObjectAnswer(_Data.FindRecord("FormFolder", "formFolderId", P_(p, "formFolderId")))
+                Return ObjectAnswer(_Data.FindRecord("FormFolder", "formFolderId", Argument(p, "formFolderId")))
             Case "FormFolder_InUse"
                 ' In use: form data is kept in it, or it holds other nodes.
-                Return (_Data.Records("FormData").Any(Function(r) CStr(r.Attribute("parentId")) = P_(p, "formFolderId")) OrElse
-                        _Data.Nodes.Any(Function(n) CStr(n.Attribute("parent")) = P_(p, "formFolderId") AndAlso CStr(n.Attribute("parentNodeType")) = NODETYPE_FORMFOLDER.ToString())).ToString()
+                Return (_Data.Records("FormData").Any(Function(r) CStr(r.Attribute("parentId")) = Argument(p, "formFolderId")) OrElse
+                        _Data.Nodes.Any(Function(n) CStr(n.Attribute("parent")) = Argument(p, "formFolderId") AndAlso CStr(n.Attribute("parentNodeType")) = NODETYPE_FORMFOLDER.ToString())).ToString()
             Case "FormFolder_Delete"
-                _Data.FindRecord("FormFolder", "formFolderId", P_(p, "formFolderId")).Remove()
-                FindNode(P_(p, "formFolderId"), NODETYPE_FORMFOLDER.ToString()).Remove()
+                _Data.FindRecord("FormFolder", "formFolderId", Argument(p, "formFolderId")).Remove()
+                FindNode(Argument(p, "formFolderId"), NODETYPE_FORMFOLDER.ToString()).Remove()
                 _Data.Save()
                 Return String.Empty
         End Select

@@ -16,22 +16,22 @@ Partial Public Class JobHandler
     Private Function RunImportJob(ByVal name As String, ByVal p As Dictionary(Of String, String), ByVal caller As CallContext) As String
         Select Case name
             Case "UploadDocumentContentPackageContent"
-                Return ObjectAnswer(UploadPackage(FirstObject(P_(p, "documentContent"))))
+                Return ObjectAnswer(UploadPackage(FirstObject(Argument(p, "documentContent"))))
             Case "GetDocumentContentPackageContent"
-                Return ObjectAnswer(ReadPackage(FirstObject(P_(p, "documentContent"))))
+                Return ObjectAnswer(ReadPackage(FirstObject(Argument(p, "documentContent"))))
             Case "DocumentImportCreateFromEmailAttachment"
-                Return CreateImportedDocument(FirstObject(P_(p, "document")), P_(p, "uploadFileName"), caller)
+                Return CreateImportedDocument(FirstObject(Argument(p, "document")), Argument(p, "uploadFileName"), caller)
             Case "GetPathPathElement"
-                Return ListAnswer(PathTo(P_(p, "recordId"), P_(p, "nodeType")))
+                Return ListAnswer(PathTo(Argument(p, "recordId"), Argument(p, "nodeType")))
             Case "SaveEmailDestinationLog"
-                SaveDestinationLog(FirstObject(P_(p, "destinationLog")))
+                SaveDestinationLog(FirstObject(Argument(p, "destinationLog")))
                 Return String.Empty
             Case "MetaForm_Field_Model_LoadResponsibleField"
                 Return ObjectAnswer(_Data.Records("Field").FirstOrDefault(Function(f) CStr(f.Attribute("name")) = "Responsible"))
 
             ' ---- what the e-mail import wizard reads when it opens ----
             Case "LoadPreferencesByUserIdNew"
-                Return ListAnswer(_Data.Records("UserPreferences").Where(Function(r) CStr(r.Attribute("userId")) = P_(p, "userId") AndAlso CStr(r.Attribute("type")) = P_(p, "type")))
+                Return ListAnswer(_Data.Records("UserPreferences").Where(Function(r) CStr(r.Attribute("userId")) = Argument(p, "userId") AndAlso CStr(r.Attribute("type")) = Argument(p, "type")))
             Case "GetDocumentDirectionList"
                 Return ListAnswer(_Data.Records("DocumentDirection"))
             Case "DocumentType_LoadAll"

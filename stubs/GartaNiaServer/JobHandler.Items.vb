@@ -12,14 +12,14 @@ Partial Public Class JobHandler
     Private Function RunItemsJob(ByVal name As String, ByVal p As Dictionary(Of String, String), ByVal caller As CallContext) As String
         Select Case name
             Case "GetOrganizationHierachyByParent"
-                Dim parentId As Integer = CInt(P_(p, "parentId"))
-                Dim parentType As Integer = CInt(P_(p, "parentType"))
+                Dim parentId As Integer = CInt(Argument(p, "parentId"))
+                Dim parentType As Integer = CInt(Argument(p, "parentType"))
                 ' Under the daily mail root, the daily mail's documents (as the daily mail explorer's level loads them).
                 Return ListAnswer(If(DailyMailTreeLevel(p), _Data.Nodes.Where(Function(n) IsChildOf(n, parentId, parentType))).Select(Function(n) HierarchyItem(n)).Where(Function(i) i IsNot Nothing).
                                   Concat(FormDataItems(parentId, parentType)).Concat(ShortcutAndRecycleBinItems(parentId, parentType, caller)))
             Case "GetOrganizationHierachyById"
                 ' One item of the grid, reloaded (e.g. a document after its check-in).
-                Dim node As XElement = _Data.Nodes.FirstOrDefault(Function(n) CStr(n.Attribute("id")) = P_(p, "id") AndAlso CStr(n.Attribute("nodeType")) = P_(p, "type"))
+                Dim node As XElement = _Data.Nodes.FirstOrDefault(Function(n) CStr(n.Attribute("id")) = Argument(p, "id") AndAlso CStr(n.Attribute("nodeType")) = Argument(p, "type"))
                 Return If(node Is Nothing, String.Empty, ObjectAnswer(HierarchyItem(node)))
         End Select
         Return Nothing

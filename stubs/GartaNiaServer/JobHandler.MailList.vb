@@ -7,9 +7,9 @@ Partial Public Class JobHandler
     ''' The mail list job of RunJob's Select named in the header.
     ''' </summary>
     Private Function RunMailListJob(ByVal name As String, ByVal p As Dictionary(Of String, String)) As String
-        Dim typeId As String = P_(p, "mailListTypeId")
-        Dim first As Date = DateTime.Parse(P_(p, "dateFrom"), Globalization.CultureInfo.InvariantCulture).Date
-        Dim last As Date = DateTime.Parse(P_(p, "dateTo"), Globalization.CultureInfo.InvariantCulture).Date
+        Dim typeId As String = Argument(p, "mailListTypeId")
+        Dim first As Date = DateTime.Parse(Argument(p, "dateFrom"), Globalization.CultureInfo.InvariantCulture).Date
+        Dim last As Date = DateTime.Parse(Argument(p, "dateTo"), Globalization.CultureInfo.InvariantCulture).Date
         Return ListAnswer(_Data.Records("Document").Where(Function(d) d.Element("documentMailList") IsNot Nothing AndAlso Attr(d.Element("documentMailList"), "mailListTypeId") = typeId AndAlso
                               DateTime.Parse(Attr(d, "created"), Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.AdjustToUniversal).Date >= first AndAlso
                               DateTime.Parse(Attr(d, "created"), Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.AdjustToUniversal).Date <= last).

@@ -14,40 +14,40 @@ Partial Public Class JobHandler
     Private Function RunMoveJob(ByVal name As String, ByVal p As Dictionary(Of String, String), ByVal caller As CallContext) As String
         Select Case name
             Case "WebServiceDocumentMove"
-                MoveDocument(P_(p, "movedocumentid"), P_(p, "movetoid"), P_(p, "movetonodetype"))
+                MoveDocument(Argument(p, "movedocumentid"), Argument(p, "movetoid"), Argument(p, "movetonodetype"))
             Case "ExecuteMoveFile"
-                Dim file As XElement = MoveTreeNode(P_(p, "movefileid"), NODETYPE_FILE.ToString(), P_(p, "movetoid"), P_(p, "movetonodetype"))
-                Dim record As XElement = _Data.FindRecord("File", "id", P_(p, "movefileid"))
-                record.SetAttributeValue("RefNodeId", P_(p, "movetoid"))
-                record.SetAttributeValue("NodeType", P_(p, "movetonodetype"))
+                Dim file As XElement = MoveTreeNode(Argument(p, "movefileid"), NODETYPE_FILE.ToString(), Argument(p, "movetoid"), Argument(p, "movetonodetype"))
+                Dim record As XElement = _Data.FindRecord("File", "id", Argument(p, "movefileid"))
+                record.SetAttributeValue("RefNodeId", Argument(p, "movetoid"))
+                record.SetAttributeValue("NodeType", Argument(p, "movetonodetype"))
                 record.SetAttributeValue("ouId", OUOf(file))
             Case "FileFolder_Move"
-                Dim folder As XElement = MoveTreeNode(P_(p, "fileFolderId"), NODETYPE_FILEFOLDER.ToString(), P_(p, "moveToId"), P_(p, "moveToNodeType"))
-                SetFileOfSubtree(folder, FileOf(P_(p, "moveToId"), P_(p, "moveToNodeType")))
+                Dim folder As XElement = MoveTreeNode(Argument(p, "fileFolderId"), NODETYPE_FILEFOLDER.ToString(), Argument(p, "moveToId"), Argument(p, "moveToNodeType"))
+                SetFileOfSubtree(folder, FileOf(Argument(p, "moveToId"), Argument(p, "moveToNodeType")))
             Case "MoveOUFolder"
-                Dim folder As XElement = MoveTreeNode(P_(p, "ouFolderId"), NODETYPE_OUFOLDER, P_(p, "moveToId"), P_(p, "moveToNodeType"))
+                Dim folder As XElement = MoveTreeNode(Argument(p, "ouFolderId"), NODETYPE_OUFOLDER, Argument(p, "moveToId"), Argument(p, "moveToNodeType"))
                 folder.SetAttributeValue("OUID", OUOf(folder))
-                Dim record As XElement = _Data.FindRecord("OUFolder", "id", P_(p, "ouFolderId"))
+                Dim record As XElement = _Data.FindRecord("OUFolder", "id", Argument(p, "ouFolderId"))
                 record.SetAttributeValue("ouId", OUOf(folder))
-                record.SetAttributeValue("parentId", If(P_(p, "moveToNodeType") = NODETYPE_OU, "0", P_(p, "moveToId")))
-                record.SetAttributeValue("parentType", If(P_(p, "moveToNodeType") = NODETYPE_OU, "0", P_(p, "moveToNodeType")))
+                record.SetAttributeValue("parentId", If(Argument(p, "moveToNodeType") = NODETYPE_OU, "0", Argument(p, "moveToId")))
+                record.SetAttributeValue("parentType", If(Argument(p, "moveToNodeType") = NODETYPE_OU, "0", Argument(p, "moveToNodeType")))
             Case "WebServiceCopy"
                 Return CopyDocument(p, caller)
             Case "SaveOUFolder"
-                Return SaveOUFolder(FirstObject(P_(p, "ouFolder")), caller).ToString()
+                Return SaveOUFolder(FirstObject(Argument(p, "ouFolder")), caller).ToString()
             Case "OrganizationalUnitFolder_InUse"
                 ' Whether a document in the OU folder (at any depth) is checked out.
-                Return InUse(P_(p, "organizationalUnitFolderId"), NODETYPE_OUFOLDER).ToString()
+                Return InUse(Argument(p, "organizationalUnitFolderId"), NODETYPE_OUFOLDER).ToString()
             Case "DeleteOUFolder"
-                DeleteEmptyNode("OUFolder", P_(p, "ouFolderId"), NODETYPE_OUFOLDER)
+                DeleteEmptyNode("OUFolder", Argument(p, "ouFolderId"), NODETYPE_OUFOLDER)
             Case "OrganizationalUnitDelete"
-                DeleteEmptyNode("OrganizationalUnit", P_(p, "organizationalUnitId"), NODETYPE_OU)
+                DeleteEmptyNode("OrganizationalUnit", Argument(p, "organizationalUnitId"), NODETYPE_OU)
             Case "LoadAllRelatedTemplates"
                 ' The templates: the documents of the template folders.
                 Dim folders As List(Of String) = _Data.Nodes.Where(Function(n) CStr(n.Attribute("nodeType")) = NODETYPE_TEMPLATEFOLDER.ToString()).Select(Function(n) CStr(n.Attribute("id"))).ToList()
                 Return ListAnswer(_Data.Records("Document").Where(Function(d) CStr(d.Attribute("parentType")) = NODETYPE_TEMPLATEFOLDER.ToString() AndAlso folders.Contains(CStr(d.Attribute("parentId"))) AndAlso CStr(d.Attribute("deleted")) <> "1"))
             Case "CreateDocumentFromTemplateServer"
-                Return CreateFromTemplate(FirstObject(P_(p, "document")), caller)
+                Return CreateFromTemplate(FirstObject(Argument(p, "document")), caller)
             Case Else
                 Return Nothing
         End Select
@@ -127,16 +127,16 @@ Partial Public Class JobHandler
     ''' too. The answer is the copy's id. No document is converted here.
     ''' </summary>
     Private Function CopyDocument(ByVal p As Dictionary(Of String, String), ByVal caller As CallContext) As String
-        If P_(p, "convertToPdf").ToLowerInvariant() = "true" Then
+        If Argument(p, "convertToPdf").ToLowerInvariant() = "true" Then
             Return ExceptionAnswer("NotSupportedException", "The stand-in converts no document to PDF.", String.Empty)
         End If
-        Dim source As XElement = DocumentRecord(P_(p, "documentId"))
+        Dim source As XElement = DocumentRecord(Argument(p, "documentId"))
         Dim copy As New XElement(source)
-        Dim title As String = If(String.IsNullOrEmpty(P_(p, "newName")), CStr(source.Attribute("title")), P_(p, "newName"))
+        Dim title As String = If(String.IsNullOrEmpty(Argument(p, "newName")), CStr(source.Attribute("title")), Argument(p, "newName"))
         copy.SetAttributeValue("title", title)
-        copy.SetAttributeValue("parentId", P_(p, "destinationId"))
-        copy.SetAttributeValue("parentType", P_(p, "destinationNodeType"))
-        copy.SetAttributeValue("fileId", FileOf(P_(p, "destinationId"), P_(p, "destinationNodeType")))
+        copy.SetAttributeValue("parentId", Argument(p, "destinationId"))
+        copy.SetAttributeValue("parentType", Argument(p, "destinationNodeType"))
+        copy.SetAttributeValue("fileId", FileOf(Argument(p, "destinationId"), Argument(p, "destinationNodeType")))
         copy.SetAttributeValue("checkOutToId", Nothing)
         copy.SetAttributeValue("checkOutDate", Nothing)
         Dim version As XElement = Versions(CStr(source.Attribute("id"))).LastOrDefault(Function(v) CStr(v.Attribute("active")) = "1")

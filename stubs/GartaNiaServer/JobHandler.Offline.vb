@@ -8,7 +8,7 @@ Partial Public Class JobHandler
     ''' The offline jobs of RunJob's Select.
     ''' </summary>
     Private Function RunOfflineJob(ByVal name As String, ByVal p As Dictionary(Of String, String), ByVal caller As CallContext) As String
-        Dim inFile = _Data.Records("Document").Where(Function(r) CStr(r.Attribute("fileId")) = P_(p, "fileId") AndAlso CStr(r.Attribute("deleted")) <> "1")
+        Dim inFile = _Data.Records("Document").Where(Function(r) CStr(r.Attribute("fileId")) = Argument(p, "fileId") AndAlso CStr(r.Attribute("deleted")) <> "1")
         Select Case name
             Case "LoadAllOnlineDocumentsInFile"
                 Return ListAnswer(inFile)

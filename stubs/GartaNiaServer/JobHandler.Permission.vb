@@ -15,12 +15,12 @@ Partial Public Class JobHandler
     Private Function RunPermissionJob(ByVal name As String, ByVal p As Dictionary(Of String, String), ByVal caller As CallContext) As String
         Select Case name
             Case "LoadPermission"
-                Return PermissionAnswer(UserFunctions(P_(p, "tableId"), P_(p, "recordId"), P_(p, "userId")))
+                Return PermissionAnswer(UserFunctions(Argument(p, "tableId"), Argument(p, "recordId"), Argument(p, "userId")))
             Case "HasPermission"
                 ' Without a record (table 0) the function is asked of the general permissions, which
                 ' the client loads from table 165, record 1.
-                Dim general As Boolean = P_(p, "tableId") = "0"
-                Return UserFunctions(If(general, "165", P_(p, "tableId")), If(general, "1", P_(p, "recordId")), P_(p, "userId")).Contains(CInt(P_(p, "functionId"))).ToString()
+                Dim general As Boolean = Argument(p, "tableId") = "0"
+                Return UserFunctions(If(general, "165", Argument(p, "tableId")), If(general, "1", Argument(p, "recordId")), Argument(p, "userId")).Contains(CInt(Argument(p, "functionId"))).ToString()
         End Select
         Return Nothing
     End Function

@@ -26,7 +26,7 @@ Partial Public Class JobHandler
             Case "LoadDtSearchQueryValidationRuleAll"
                 Return ListAnswer(_Data.Records("DtSearchQueryValidationRule"))
             Case "GetOrganizationHierachySearch"
-                Dim search As XElement = FirstObject(P_(p, "search"))
+                Dim search As XElement = FirstObject(Argument(p, "search"))
                 Dim hits As List(Of XElement) = SearchNodes(search).ToList()
                 Dim limit As Integer = ResultLimit(search)
                 ' The first entry is no hit: its display name carries the server's times
@@ -40,7 +40,7 @@ Partial Public Class JobHandler
                 ' The detailed result list of the search tab: a page of SearchResult elements, ahead
                 ' of them one that carries the totals (found, pages, more results) and the times;
                 ' the hits in the order of the search's sorting.
-                Dim search As XElement = FirstObject(P_(p, "search"))
+                Dim search As XElement = FirstObject(Argument(p, "search"))
                 Dim hits As List(Of XElement) = Sorted(SearchNodes(search), search).Take(ResultLimit(search)).ToList()
                 Dim perPage As Integer = Math.Max(1, CInt(If(CStr(search.Attribute("itemsPerPage")), "0")))
                 Dim page As Integer = Math.Max(1, CInt(If(CStr(search.Attribute("currentPage")), "1")))
@@ -49,7 +49,7 @@ Partial Public Class JobHandler
                 Return ListAnswer({statistics}.Concat(hits.Skip((page - 1) * perPage).Take(perPage).Select(Function(n) SearchResultElement(n, hits.Count))))
             Case "LoadFilesByNumber"
                 ' The quick search by a file's number: "t" and the file, or "f" when no file has it.
-                Dim file As XElement = _Data.Records("File").FirstOrDefault(Function(f) String.Equals(CStr(f.Attribute("number")), P_(p, "number").Trim(), StringComparison.OrdinalIgnoreCase))
+                Dim file As XElement = _Data.Records("File").FirstOrDefault(Function(f) String.Equals(CStr(f.Attribute("number")), Argument(p, "number").Trim(), StringComparison.OrdinalIgnoreCase))
                 Return If(file Is Nothing, "f", "t" & ObjectAnswer(file))
             Case "Contact_Search"
                 ' The address book's search: the companies and persons (Company and Person records)
@@ -57,11 +57,11 @@ Partial Public Class JobHandler
                 ' name holds the name searched for and whose details hold the free text.
                 Dim preferences As XElement = If(p.ContainsKey("searchPreferences"), Unpacked(FirstObject(p("searchPreferences"))), New XElement("AddressBookSearchUserPreferences"))
                 Dim listId As String = If(CStr(preferences.Attribute("contactListId")), "-1")
-                Dim found As List(Of XElement) = {"8", "7"}.Where(Function(t) P_(p, "tableId") = t OrElse (P_(p, "tableId") <> "7" AndAlso P_(p, "tableId") <> "8")).
+                Dim found As List(Of XElement) = {"8", "7"}.Where(Function(t) Argument(p, "tableId") = t OrElse (Argument(p, "tableId") <> "7" AndAlso Argument(p, "tableId") <> "8")).
                     SelectMany(Function(t) _Data.Records(If(t = "8", "Company", "Person"))).
                     Where(Function(c) (listId.StartsWith("-") OrElse listId = "0" OrElse CStr(c.Attribute("contactTypeId")) = listId) AndAlso
                                       Matches(String.Join(" ", {"displayName", "firstName", "lastName"}.Select(Function(a) CStr(c.Attribute(a)))), CStr(preferences.Attribute("name"))) AndAlso
-                                      Matches(String.Join(" ", c.Attributes().Select(Function(a) a.Value)), P_(p, "searchFor") & " " & CStr(preferences.Attribute("freeText")))).ToList()
+                                      Matches(String.Join(" ", c.Attributes().Select(Function(a) a.Value)), Argument(p, "searchFor") & " " & CStr(preferences.Attribute("freeText")))).ToList()
                 Return ObjectAnswer(New XElement("ContactSearchResult", New XAttribute("totalContactsInList", found.Count), New XAttribute("totalContactsInLetter", found.Count),
                                                  New XAttribute("visibleContactsInList", found.Count), New XAttribute("visibleContactsInLetter", found.Count),
                                                  New XElement("contacts", found.Select(Function(c) New XElement(c)))))
@@ -69,7 +69,7 @@ Partial Public Class JobHandler
                 ' The tree nodes from the top down to the node (parentId, parentType), which opening
                 ' a hit follows through the tree.
                 Dim path As New List(Of XElement)
-                Dim current As XElement = _Data.Nodes.FirstOrDefault(Function(n) CStr(n.Attribute("id")) = P_(p, "parentId") AndAlso CStr(n.Attribute("nodeType")) = P_(p, "parentType"))
+                Dim current As XElement = _Data.Nodes.FirstOrDefault(Function(n) CStr(n.Attribute("id")) = Argument(p, "parentId") AndAlso CStr(n.Attribute("nodeType")) = Argument(p, "parentType"))
                 While current IsNot Nothing AndAlso path.Count < 50
                     path.Insert(0, WithHasChildren(current, False))
                     Dim parentId As String = CStr(current.Attribute("parent"))
@@ -80,9 +80,9 @@ Partial Public Class JobHandler
             Case "ExplorerView_LoadByNodeType"
                 ' The user's views of a kind (the result views of the search tab ...): ExplorerView
                 ' records of that type (t); below, one view by its id.
-                Return ListAnswer(_Data.Records("ExplorerView").Where(Function(v) CStr(v.Attribute("t")) = P_(p, "type")))
+                Return ListAnswer(_Data.Records("ExplorerView").Where(Function(v) CStr(v.Attribute("t")) = Argument(p, "type")))
             Case "ExplorerView_LoadById"
-                Return ObjectAnswer(_Data.FindRecord("ExplorerView", "id", P_(p, "explorerViewId")))
+                Return ObjectAnswer(_Data.FindRecord("ExplorerView", "id", Argument(p, "explorerViewId")))
             Case "Search_Criteria_LoadAllSharedForCurrentUser"
                 ' The saved searches other users share (shared="1").
                 Dim user As XElement = _Data.FindUser("account", caller.UserName)
@@ -91,12 +91,12 @@ Partial Public Class JobHandler
                 ' A text the user searched for (free text, title ...), kept with its type and time.
                 Dim user As XElement = _Data.FindUser("account", caller.UserName)
                 _Data.AddRecord(New XElement("MostRecentlyUsedString", New XAttribute("userId", If(user Is Nothing, "0", CStr(user.Attribute("userId")))),
-                                             New XAttribute("type", P_(p, "type")), New XAttribute("recordString", P_(p, "recordString")), New XAttribute("used", DateTime.UtcNow.ToString("u"))))
+                                             New XAttribute("type", Argument(p, "type")), New XAttribute("recordString", Argument(p, "recordString")), New XAttribute("used", DateTime.UtcNow.ToString("u"))))
                 Return String.Empty
             Case "Save_PreferencesPerUser"
                 ' The user's preferences of a type (the quick search's choices, the last search ...),
                 ' kept as UserPreferences records: a new one gets the next id, a known id is replaced.
-                Dim preference As XElement = FirstObject(P_(p, "preference"))
+                Dim preference As XElement = FirstObject(Argument(p, "preference"))
                 preference.Name = "UserPreferences"
                 Dim id As Integer = CInt(If(CStr(preference.Attribute("id")), "0"))
                 Dim existing As XElement = If(id > 0, _Data.FindRecord("UserPreferences", "id", id.ToString()), Nothing)

@@ -25,30 +25,30 @@ Partial Public Class JobHandler
     Private Function RunShortcutsJob(ByVal name As String, ByVal p As Dictionary(Of String, String), ByVal caller As CallContext) As String
         Select Case name
             Case "ShortCut_Save"
-                Return SaveShortcut(FirstObject(P_(p, "shortCut"))).ToString()
+                Return SaveShortcut(FirstObject(Argument(p, "shortCut"))).ToString()
             Case "ShortCut_Exists"
-                Dim shortcut As XElement = FirstObject(P_(p, "shortCut"))
+                Dim shortcut As XElement = FirstObject(Argument(p, "shortCut"))
                 Return (FindShortcut(CStr(shortcut.Attribute("nodeId")), CStr(shortcut.Attribute("nodeType")), CStr(shortcut.Attribute("recordId")), CStr(shortcut.Attribute("tableId"))) IsNot Nothing).ToString()
             Case "ShortCut_LoadShortCutId"
-                Dim shortcut As XElement = FindShortcut(P_(p, "nodeId"), P_(p, "nodeType"), P_(p, "recordId"), P_(p, "tableId"))
+                Dim shortcut As XElement = FindShortcut(Argument(p, "nodeId"), Argument(p, "nodeType"), Argument(p, "recordId"), Argument(p, "tableId"))
                 Return If(shortcut Is Nothing, "0", CStr(shortcut.Attribute("shortCutId")))
             Case "ShortCut_Delete"
-                Dim shortcut As XElement = _Data.FindRecord("Shortcut", "shortCutId", P_(p, "shortCutId"))
+                Dim shortcut As XElement = _Data.FindRecord("Shortcut", "shortCutId", Argument(p, "shortCutId"))
                 If shortcut Is Nothing Then Return String.Empty
                 shortcut.Remove()
-                Dim node As XElement = _Data.Nodes.FirstOrDefault(Function(n) CStr(n.Attribute("shortCutId")) = P_(p, "shortCutId"))
+                Dim node As XElement = _Data.Nodes.FirstOrDefault(Function(n) CStr(n.Attribute("shortCutId")) = Argument(p, "shortCutId"))
                 If node IsNot Nothing Then node.Remove()
                 _Data.Save()
                 Return String.Empty
             Case "FavouriteContent_Save"
-                Return SaveRecord(FirstObject(P_(p, "favouriteContent")), "favouriteContentId", caller).ToString()
+                Return SaveRecord(FirstObject(Argument(p, "favouriteContent")), "favouriteContentId", caller).ToString()
             Case "FavouriteFolder_Save"
-                Return SaveRecord(FirstObject(P_(p, "favouriteFolder")), "favouriteFolderId", caller).ToString()
+                Return SaveRecord(FirstObject(Argument(p, "favouriteFolder")), "favouriteFolderId", caller).ToString()
             Case "FavouriteFolder_LoadById"
-                Return ObjectAnswer(_Data.FindRecord("FavouriteFolder", "favouriteFolderId", P_(p, "favouriteFolderId")))
+                Return ObjectAnswer(_Data.FindRecord("FavouriteFolder", "favouriteFolderId", Argument(p, "favouriteFolderId")))
             Case "FavouriteFolder_Delete"
                 ' The folder and what it holds.
-                For Each record As XElement In _Data.Records("FavouriteFolder").Concat(_Data.Records("FavouriteContent")).Where(Function(r) CStr(r.Attribute("favouriteFolderId")) = P_(p, "favouriteFolderId")).ToList()
+                For Each record As XElement In _Data.Records("FavouriteFolder").Concat(_Data.Records("FavouriteContent")).Where(Function(r) CStr(r.Attribute("favouriteFolderId")) = Argument(p, "favouriteFolderId")).ToList()
                     record.Remove()
                 Next
                 _Data.Save()
@@ -144,7 +144,7 @@ Partial Public Class JobHandler
     ''' the caller has folders.
     ''' </summary>
     Private Function WithFavouriteFolders(ByVal level As IEnumerable(Of XElement), ByVal p As Dictionary(Of String, String), ByVal caller As CallContext) As IEnumerable(Of XElement)
-        Dim folderId As String = FavouriteFolderOf(CInt(P_(p, "parentId")), CInt(P_(p, "parentType")))
+        Dim folderId As String = FavouriteFolderOf(CInt(Argument(p, "parentId")), CInt(Argument(p, "parentType")))
         If folderId IsNot Nothing Then Return FavouriteFolders(folderId, caller).Select(Function(f) FavouriteFolderNode(f, caller)).ToList()
         For Each node As XElement In level.Where(Function(n) FavouriteFolderOf(CInt(n.Attribute("id")), CInt(n.Attribute("nodeType"))) = FAVOURITES_ROOT)
             node.SetAttributeValue("hasChildren", If(FavouriteFolders(FAVOURITES_ROOT, caller).Any(), "1", "0"))

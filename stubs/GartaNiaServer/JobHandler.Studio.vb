@@ -26,80 +26,80 @@ Partial Public Class JobHandler
         Select Case name
             Case "Workflow_CheckName"
                 ' True: another workflow (not deleted) has that name already.
-                Return Workflows().Any(Function(w) CStr(w.Attribute("workflowId")) <> P_(p, "workflowId") AndAlso
-                                           String.Equals(CStr(w.Attribute("name")), P_(p, "name"), StringComparison.OrdinalIgnoreCase)).ToString()
+                Return Workflows().Any(Function(w) CStr(w.Attribute("workflowId")) <> Argument(p, "workflowId") AndAlso
+                                           String.Equals(CStr(w.Attribute("name")), Argument(p, "name"), StringComparison.OrdinalIgnoreCase)).ToString()
             Case "Workflow_Copy"
-                Return ObjectAnswer(CopyWorkflow(P_(p, "sourceWorkflowId"), P_(p, "newName"), caller))
+                Return ObjectAnswer(CopyWorkflow(Argument(p, "sourceWorkflowId"), Argument(p, "newName"), caller))
             Case "Workflow_Disable"
-                Dim workflow As XElement = _Data.FindRecord("Workflow", "workflowId", P_(p, "id"))
+                Dim workflow As XElement = _Data.FindRecord("Workflow", "workflowId", Argument(p, "id"))
                 If workflow Is Nothing Then Return False.ToString()
                 workflow.SetAttributeValue("isDeleted", "1")
                 _Data.Save()
                 Return True.ToString()
             Case "Workflow_Delete"
-                For Each version In VersionsOf(P_(p, "id"))
+                For Each version In VersionsOf(Argument(p, "id"))
                     Dim versionId As String = CStr(version.Attribute("workflowVersionId"))
                     _Data.Records("WorkflowVersionProperty").Where(Function(r) CStr(r.Attribute("workflowVersionId")) = versionId).Remove()
                     _Data.Records("WorkflowVersionMethod").Where(Function(r) CStr(r.Attribute("workflowVersionId")) = versionId).Remove()
                     version.Remove()
                 Next
-                DeleteRecord("Workflow", "workflowId", P_(p, "id"))
+                DeleteRecord("Workflow", "workflowId", Argument(p, "id"))
                 Return String.Empty
             Case "Workflow_LoadRelatedObjectTypeIds"
-                Return String.Join(",", RelatedTypes(P_(p, "workflowId"), P_(p, "tableId")).Select(Function(r) CStr(r.Attribute("objectTypeId"))))
+                Return String.Join(",", RelatedTypes(Argument(p, "workflowId"), Argument(p, "tableId")).Select(Function(r) CStr(r.Attribute("objectTypeId"))))
             Case "Workflow_SaveRelatedObjectTypeIds"
-                RelatedTypes(P_(p, "workflowId"), P_(p, "tableId")).Remove()
-                For Each id In P_(p, "ids").Split({","c}, StringSplitOptions.RemoveEmptyEntries)
-                    _Data.AddRecord(New XElement("WorkflowRelatedObjectType", New XAttribute("workflowId", P_(p, "workflowId")), New XAttribute("tableId", P_(p, "tableId")), New XAttribute("objectTypeId", id)))
+                RelatedTypes(Argument(p, "workflowId"), Argument(p, "tableId")).Remove()
+                For Each id In Argument(p, "ids").Split({","c}, StringSplitOptions.RemoveEmptyEntries)
+                    _Data.AddRecord(New XElement("WorkflowRelatedObjectType", New XAttribute("workflowId", Argument(p, "workflowId")), New XAttribute("tableId", Argument(p, "tableId")), New XAttribute("objectTypeId", id)))
                 Next
                 _Data.Save()
                 Return String.Empty
             Case "WorkflowCopyPermissionAndTypes"
-                CopyPermissionsAndTypes(P_(p, "workflowId"), P_(p, "targetWorkflowId"), IsYes(P_(p, "copyPermissions")), IsYes(P_(p, "copyTypes")))
+                CopyPermissionsAndTypes(Argument(p, "workflowId"), Argument(p, "targetWorkflowId"), IsYes(Argument(p, "copyPermissions")), IsYes(Argument(p, "copyTypes")))
                 Return String.Empty
             Case "LoadPermissionByNodeIdAndType"
-                If P_(p, "nodeType") <> NODETYPE_WORKFLOW Then Return ListAnswer(Enumerable.Empty(Of XElement)())
-                Return ListAnswer(WorkflowPermissions(P_(p, "nodeId")))
+                If Argument(p, "nodeType") <> NODETYPE_WORKFLOW Then Return ListAnswer(Enumerable.Empty(Of XElement)())
+                Return ListAnswer(WorkflowPermissions(Argument(p, "nodeId")))
 
             ' ---- the Event Manager tab ----
             Case "GetAllWorkflowSystemEvents"
                 Return ListAnswer(_Data.Records("WorkflowSystemEvent"))
             Case "SaveWorkflowSystemEvent"
-                Dim link As XElement = FirstObject(P_(p, "workflowSystemEvent"))
+                Dim link As XElement = FirstObject(Argument(p, "workflowSystemEvent"))
                 Dim stored As XElement = SystemEventLink(CStr(link.Attribute("workflowId")), CStr(link.Attribute("systemEventId")))
                 If stored IsNot Nothing Then stored.Remove()
                 _Data.AddRecord(link)
                 Return String.Empty
             Case "DeleteWorkflowSystemEvent"
-                Dim stored As XElement = SystemEventLink(P_(p, "workflowId"), P_(p, "systemEventId"))
+                Dim stored As XElement = SystemEventLink(Argument(p, "workflowId"), Argument(p, "systemEventId"))
                 If stored IsNot Nothing Then
                     stored.Remove()
                     _Data.Save()
                 End If
                 Return String.Empty
             Case "MetaForm_FormLoadByType"
-                Return ListAnswer(_Data.Records("Form").Where(Function(r) CStr(r.Attribute("type")) = P_(p, "type")))
+                Return ListAnswer(_Data.Records("Form").Where(Function(r) CStr(r.Attribute("type")) = Argument(p, "type")))
 
             ' ---- the Monitor tab ----
             Case "LoadAllWorkflowInstanceNodes"
                 ' Each with the number of events waiting to be sent to it.
-                Return ListAnswer(FilteredInstances(FirstObject(P_(p, "filter"))).Select(Function(node)
+                Return ListAnswer(FilteredInstances(FirstObject(Argument(p, "filter"))).Select(Function(node)
                                                                                           Dim counted As New XElement(node)
                                                                                           counted.SetAttributeValue("eventCount", EventsToBeSent(node).Count())
                                                                                           Return counted
                                                                                       End Function))
             Case "GetWorkflowInstanceById"
-                Return ObjectAnswer(InstanceOf(_Data.FindRecord("WorkflowInstanceNode", "workflowInstanceId", P_(p, "id"))))
+                Return ObjectAnswer(InstanceOf(_Data.FindRecord("WorkflowInstanceNode", "workflowInstanceId", Argument(p, "id"))))
             Case "SaveWorkflowInstance"
-                Return SaveInstance(FirstObject(P_(p, "workflowInstance")))
+                Return SaveInstance(FirstObject(Argument(p, "workflowInstance")))
             Case "GetWorkflowSendEventList"
                 Return ListAnswer(_Data.Records("WorkflowSendEvent"))
             Case "GetSendEventsByInstanceId"
-                Return ListAnswer(EventsToBeSent(_Data.FindRecord("WorkflowInstanceNode", "workflowInstanceId", P_(p, "instanceid"))))
+                Return ListAnswer(EventsToBeSent(_Data.FindRecord("WorkflowInstanceNode", "workflowInstanceId", Argument(p, "instanceid"))))
             Case "AddEventToWorkflowSendEventQueue"
-                Dim queued As New XElement("WorkflowSendEvent", New XAttribute("workflowSendEventId", 0), New XAttribute("workflowInstance", P_(p, "workflowInstance")),
-                                           New XAttribute("eventNumber", P_(p, "eventNumber")), New XAttribute("lastError", String.Empty),
-                                           New XAttribute("approverId", P_(p, "approverId")), New XAttribute("approverName", P_(p, "approverName")))
+                Dim queued As New XElement("WorkflowSendEvent", New XAttribute("workflowSendEventId", 0), New XAttribute("workflowInstance", Argument(p, "workflowInstance")),
+                                           New XAttribute("eventNumber", Argument(p, "eventNumber")), New XAttribute("lastError", String.Empty),
+                                           New XAttribute("approverId", Argument(p, "approverId")), New XAttribute("approverName", Argument(p, "approverName")))
                 Return StoreRecord(queued, "workflowSendEventId").ToString()
         End Select
         Return Nothing

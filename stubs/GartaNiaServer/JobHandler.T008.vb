@@ -10,11 +10,11 @@ Partial Public Class JobHandler
     Private Function RunCurrentUserJob(ByVal name As String, ByVal p As Dictionary(Of String, String), ByVal caller As CallContext) As String
         Select Case name
             Case "User_PasswordHistory_AlreadyUsed"
-                Return _Data.WasPasswordUsed(P_(p, "userId"), P_(p, "password")).ToString()
+                Return _Data.WasPasswordUsed(Argument(p, "userId"), Argument(p, "password")).ToString()
             Case "User_SetHomeDirectory"
-                Dim user As XElement = _Data.FindUser("userId", P_(p, "userId"))
+                Dim user As XElement = _Data.FindUser("userId", Argument(p, "userId"))
                 If user Is Nothing Then Return String.Empty
-                user.SetAttributeValue("homeDirectory", P_(p, "homeDirectory"))
+                user.SetAttributeValue("homeDirectory", Argument(p, "homeDirectory"))
                 _Data.Save()
                 Return String.Empty
         End Select

@@ -44,43 +44,43 @@ Partial Public Class JobHandler
             ' ---- tasks ----
             Case "LoadAllNotificationsByType", "LoadAllNotificationsByTypeAndUser", "LoadAllNotificationsByList"
                 Dim forUser As Integer = If(p.ContainsKey("userId") AndAlso CInt(p("userId")) > 0, CInt(p("userId")), userId)
-                Dim tasks As IEnumerable(Of XElement) = Notifications().Where(Function(n) Attr(n, "type") = P_(p, "type") AndAlso IsVisibleTo(n, forUser) AndAlso
-                                                                                  MatchesFilter(n, CInt(P_(p, "filterType")), forUser))
-                If CInt(P_(p, "recordId")) > 0 Then tasks = tasks.Where(Function(n) Attr(n, "referenceTableId") = P_(p, "tableId") AndAlso Attr(n, "referenceId") = P_(p, "recordId"))
+                Dim tasks As IEnumerable(Of XElement) = Notifications().Where(Function(n) Attr(n, "type") = Argument(p, "type") AndAlso IsVisibleTo(n, forUser) AndAlso
+                                                                                  MatchesFilter(n, CInt(Argument(p, "filterType")), forUser))
+                If CInt(Argument(p, "recordId")) > 0 Then tasks = tasks.Where(Function(n) Attr(n, "referenceTableId") = Argument(p, "tableId") AndAlso Attr(n, "referenceId") = Argument(p, "recordId"))
                 If p.ContainsKey("taskListId") AndAlso CInt(p("taskListId")) > 0 Then tasks = tasks.Where(Function(n) Attr(n, "taskListId") = p("taskListId"))
                 If p.ContainsKey("taskListIdList") AndAlso p("taskListIdList") <> "" Then tasks = tasks.Where(Function(n) p("taskListIdList").Split(";"c).Contains(Attr(n, "taskListId")))
                 Return ListAnswer(tasks)
             Case "LoadNotificationById"
-                Return ObjectAnswer(Notifications().FirstOrDefault(Function(n) Attr(n, "notificationId") = P_(p, "notificationId")))
+                Return ObjectAnswer(Notifications().FirstOrDefault(Function(n) Attr(n, "notificationId") = Argument(p, "notificationId")))
             Case "SaveNotification"
-                Return SaveNotification(FirstObject(P_(p, "notification")), user).ToString()
+                Return SaveNotification(FirstObject(Argument(p, "notification")), user).ToString()
             Case "DeleteNotification"
-                Dim task As XElement = Notifications().FirstOrDefault(Function(n) Attr(n, "notificationId") = P_(p, "notificationId"))
+                Dim task As XElement = Notifications().FirstOrDefault(Function(n) Attr(n, "notificationId") = Argument(p, "notificationId"))
                 If task IsNot Nothing Then
                     task.Remove()
                     _Data.Save()
                 End If
                 Return String.Empty
             Case "MoveTask"
-                Dim task As XElement = Notifications().FirstOrDefault(Function(n) Attr(n, "notificationId") = P_(p, "moveTaskId"))
+                Dim task As XElement = Notifications().FirstOrDefault(Function(n) Attr(n, "notificationId") = Argument(p, "moveTaskId"))
                 If task IsNot Nothing Then
-                    task.SetAttributeValue("taskListId", P_(p, "moveToId"))
+                    task.SetAttributeValue("taskListId", Argument(p, "moveToId"))
                     _Data.Save()
                 End If
                 Return String.Empty
             Case "TaskList_LoadById"
-                Return ObjectAnswer(_Data.FindRecord("TaskList", "taskListId", P_(p, "taskListId")))
+                Return ObjectAnswer(_Data.FindRecord("TaskList", "taskListId", Argument(p, "taskListId")))
             Case "TaskList_Save"
-                Return SaveRecord(FirstObject(P_(p, "taskList")), "TaskList", "taskListId").ToString()
+                Return SaveRecord(FirstObject(Argument(p, "taskList")), "TaskList", "taskListId").ToString()
             Case "UserInformation_LoadById"
                 ' Who a task is assigned to, who made it: the user's information.
-                Dim found As XElement = _Data.FindUser("userId", P_(p, "userId"))
+                Dim found As XElement = _Data.FindUser("userId", Argument(p, "userId"))
                 If found Is Nothing Then Return String.Empty
                 Return ObjectAnswer(New XElement("UserInformation", New XAttribute("displayName", Attr(found, "userName")),
                     found.Attributes().Where(Function(a) {"userId", "account", "domain", "initials", "firstName", "lastName", "description", "title", "department", "company", "managerId", "office", "userType", "hasPassword", "language", "isDefinedBySetting"}.Contains(a.Name.LocalName))))
             Case "Group_LoadGroupsByUserIdWithParents"
                 ' The user's groups (GroupMember records) and the groups above them (GroupRelation): the agenda asks them for a meeting's jobs.
-                Dim groupIds As New HashSet(Of String)(_Data.Records("GroupMember").Where(Function(m) Attr(m, "userId") = P_(p, "userId")).Select(Function(m) Attr(m, "groupId")))
+                Dim groupIds As New HashSet(Of String)(_Data.Records("GroupMember").Where(Function(m) Attr(m, "userId") = Argument(p, "userId")).Select(Function(m) Attr(m, "groupId")))
                 Dim added As Boolean = True
                 While added
                     Dim parents = _Data.Records("GroupRelation").Where(Function(r) groupIds.Contains(Attr(r, "childId"))).Select(Function(r) Attr(r, "parentId")).ToList()
@@ -88,17 +88,17 @@ Partial Public Class JobHandler
                 End While
                 Return ListAnswer(_Data.Records("Group").Where(Function(g) groupIds.Contains(Attr(g, "groupId"))))
             Case "TaskType_LoadById"
-                Return ObjectAnswer(_Data.FindRecord("TaskType", "taskTypeId", P_(p, "taskTypeId")))
+                Return ObjectAnswer(_Data.FindRecord("TaskType", "taskTypeId", Argument(p, "taskTypeId")))
 
             ' ---- subscriptions: an alert set on a record for its users ----
             Case "JobSubscriptionSave"
-                Return SaveSubscription(FirstObject(P_(p, "subscription")), userId).ToString()
+                Return SaveSubscription(FirstObject(Argument(p, "subscription")), userId).ToString()
             Case "JobSubscriptionLoadByObject"
-                Return ObjectAnswer(Subscriptions(P_(p, "tableId"), P_(p, "recordId")).FirstOrDefault(Function(s) Attr(s, "ownerId") = userId.ToString()))
+                Return ObjectAnswer(Subscriptions(Argument(p, "tableId"), Argument(p, "recordId")).FirstOrDefault(Function(s) Attr(s, "ownerId") = userId.ToString()))
             Case "JobSubscriptionGetAllByObject"
-                Return ListAnswer(Subscriptions(P_(p, "tableId"), P_(p, "recordId")))
+                Return ListAnswer(Subscriptions(Argument(p, "tableId"), Argument(p, "recordId")))
             Case "JobSubscriptionDelete"
-                For Each subscription As XElement In _Data.Records("Subscription").Where(Function(s) Attr(s, "subscriptionId") = P_(p, "subscriptionId")).ToList()
+                For Each subscription As XElement In _Data.Records("Subscription").Where(Function(s) Attr(s, "subscriptionId") = Argument(p, "subscriptionId")).ToList()
                     subscription.Remove()
                 Next
                 _Data.Save()
@@ -120,9 +120,9 @@ Partial Public Class JobHandler
                 End If
                 Return ListAnswer(alerts)
             Case "Alert_LoadById"
-                Return ObjectAnswer(_Data.FindRecord("AlertNotification", "alertId", P_(p, "alertId")))
+                Return ObjectAnswer(_Data.FindRecord("AlertNotification", "alertId", Argument(p, "alertId")))
             Case "Alert_Save"
-                Dim alert As XElement = FirstObject(P_(p, "alert"))
+                Dim alert As XElement = FirstObject(Argument(p, "alert"))
                 Dim saved As XElement = _Data.FindRecord("AlertNotification", "alertId", Attr(alert, "alertId"))
                 If saved Is Nothing Then Return SaveRecord(New XElement("AlertNotification", alert.Attributes()), "AlertNotification", "alertId").ToString()
                 For Each attribute As XAttribute In alert.Attributes()
@@ -131,7 +131,7 @@ Partial Public Class JobHandler
                 _Data.Save()
                 Return Attr(saved, "alertId")
             Case "Alert_Complete", "Alert_Delete"
-                Dim alert As XElement = _Data.FindRecord("AlertNotification", "alertId", P_(p, "alertId"))
+                Dim alert As XElement = _Data.FindRecord("AlertNotification", "alertId", Argument(p, "alertId"))
                 If alert IsNot Nothing AndAlso Attr(alert, "userId") = userId.ToString() Then
                     If name = "Alert_Delete" Then alert.Remove() Else alert.SetAttributeValue("completed", DateTime.UtcNow.ToString("u"))
                     _Data.Save()
@@ -140,71 +140,71 @@ Partial Public Class JobHandler
 
             ' ---- the agenda: committees and their meetings (tree nodes too), agenda items (documents of a meeting) and their attachments ----
             Case "Agenda_CommitteeSave"
-                Return SaveCommittee(FirstObject(P_(p, "committee"))).ToString()
+                Return SaveCommittee(FirstObject(Argument(p, "committee"))).ToString()
             Case "Agenda_CommitteeLoadById"
-                Return ObjectAnswer(_Data.FindRecord("Committee", "id", P_(p, "id")))
+                Return ObjectAnswer(_Data.FindRecord("Committee", "id", Argument(p, "id")))
             Case "Agenda_MeetingSave"
-                Return SaveMeeting(FirstObject(P_(p, "meeting")), userId).ToString()
+                Return SaveMeeting(FirstObject(Argument(p, "meeting")), userId).ToString()
             Case "Agenda_MeetingLoadById"
-                Return ObjectAnswer(_Data.FindRecord("AgendaMeeting", "agendaMeetingId", P_(p, "meetingId")))
+                Return ObjectAnswer(_Data.FindRecord("AgendaMeeting", "agendaMeetingId", Argument(p, "meetingId")))
             Case "Agenda_Meeting_LoadByCommitteeId", "Agenda_MeetingLoadUpcoming", "Agenda_MeetingLoadCompleted"
                 ' Upcoming: not ended yet; completed: ended (MeetingEnded and later).
-                Return ListAnswer(_Data.Records("AgendaMeeting").Where(Function(m) Attr(m, "agendaCommitteeId") = P_(p, "committeeId") AndAlso
+                Return ListAnswer(_Data.Records("AgendaMeeting").Where(Function(m) Attr(m, "agendaCommitteeId") = Argument(p, "committeeId") AndAlso
                     (name = "Agenda_Meeting_LoadByCommitteeId" OrElse (name = "Agenda_MeetingLoadCompleted") = (CInt(If(Attr(m, "status") = "", "0", Attr(m, "status"))) >= MEETING_ENDED))).
                     OrderBy(Function(m) Attr(m, "start")))
             Case "Agenda_FolderSave"
-                Dim folder As XElement = FirstObject(P_(p, "folder"))
+                Dim folder As XElement = FirstObject(Argument(p, "folder"))
                 folder.Name = "AgendaFolder"
                 Dim folderId As Integer = SaveRecord(folder, "AgendaFolder", "id")
                 SetTreeNode("AgendaFolderNode", folderId, NODETYPE_AGENDA_FOLDER, Attr(folder, "name"), Attr(folder, "parentId"), Attr(folder, "parentType"), New XAttribute("hasContent", "0"))
                 Return folderId.ToString()
             Case "Agenda_FolderLoadById"
                 ' Kept as AgendaFolder beside the file folders, answered in the model's Folder form.
-                Dim folder As XElement = _Data.FindRecord("AgendaFolder", "id", P_(p, "id"))
+                Dim folder As XElement = _Data.FindRecord("AgendaFolder", "id", Argument(p, "id"))
                 Return ObjectAnswer(If(folder Is Nothing, Nothing, New XElement("Folder", folder.Attributes())))
             Case "Agenda_FolderDelete"
-                RemoveAgendaRecord("AgendaFolder", "id", P_(p, "id"), NODETYPE_AGENDA_FOLDER)
+                RemoveAgendaRecord("AgendaFolder", "id", Argument(p, "id"), NODETYPE_AGENDA_FOLDER)
                 Return String.Empty
             Case "Agenda_MeetingSaveStatus"
-                Dim meeting As XElement = _Data.FindRecord("AgendaMeeting", "agendaMeetingId", P_(p, "meetingId"))
+                Dim meeting As XElement = _Data.FindRecord("AgendaMeeting", "agendaMeetingId", Argument(p, "meetingId"))
                 If meeting Is Nothing Then Return String.Empty
-                meeting.SetAttributeValue("status", P_(p, "status"))
+                meeting.SetAttributeValue("status", Argument(p, "status"))
                 SaveMeeting(meeting, userId)
                 Return String.Empty
             Case "Agenda_MeetingDelete"
-                RemoveAgendaRecord("AgendaMeeting", "agendaMeetingId", P_(p, "meetingId"), NODETYPE_AGENDA_MEETING)
+                RemoveAgendaRecord("AgendaMeeting", "agendaMeetingId", Argument(p, "meetingId"), NODETYPE_AGENDA_MEETING)
                 Return String.Empty
             Case "Agenda_CommitteeDelete"
                 ' The committee leaves with its meetings.
-                For Each meeting As XElement In _Data.Records("AgendaMeeting").Where(Function(m) Attr(m, "agendaCommitteeId") = P_(p, "id")).ToList()
+                For Each meeting As XElement In _Data.Records("AgendaMeeting").Where(Function(m) Attr(m, "agendaCommitteeId") = Argument(p, "id")).ToList()
                     RemoveAgendaRecord("AgendaMeeting", "agendaMeetingId", Attr(meeting, "agendaMeetingId"), NODETYPE_AGENDA_MEETING)
                 Next
-                RemoveAgendaRecord("Committee", "id", P_(p, "id"), NODETYPE_AGENDA_COMMITTEE)
+                RemoveAgendaRecord("Committee", "id", Argument(p, "id"), NODETYPE_AGENDA_COMMITTEE)
                 Return String.Empty
             Case "Agenda_CommitteeMemberLoadByCommitteeId"
-                Return ListAnswer(_Data.Records("CommitteeMember").Where(Function(m) Attr(m, "commiteeId") = P_(p, "committeeId")))
+                Return ListAnswer(_Data.Records("CommitteeMember").Where(Function(m) Attr(m, "commiteeId") = Argument(p, "committeeId")))
             Case "AgendaItem_Save"
-                Return SaveAgendaItem(FirstObject(P_(p, "agendaItem"))).ToString()
+                Return SaveAgendaItem(FirstObject(Argument(p, "agendaItem"))).ToString()
             Case "AgendaItem_LoadById"
-                Return ObjectAnswer(_Data.FindRecord("AgendaItem", "agendaItemId", P_(p, "agendaItemId")))
+                Return ObjectAnswer(_Data.FindRecord("AgendaItem", "agendaItemId", Argument(p, "agendaItemId")))
             Case "GartaNia_Fundamentals_Provider_AgendaAttachment_Save"
-                Dim attachment As XElement = FirstObject(P_(p, "agendaAttachment"))
+                Dim attachment As XElement = FirstObject(Argument(p, "agendaAttachment"))
                 Dim document As XElement = ReferencedRecord(TABLE_DOCUMENT.ToString(), Attr(attachment, "documentId"))
                 If document IsNot Nothing Then attachment.SetAttributeValue("extension", Attr(document, "extension"))
                 Return SaveRecord(attachment, "AgendaAttachment", "agendaAttachmentId").ToString()
             Case "GartaNia_Fundamentals_Provider_AgendaAttachment_LoadById"
-                Return ObjectAnswer(_Data.FindRecord("AgendaAttachment", "agendaAttachmentId", P_(p, "agendaAttachmentId")))
+                Return ObjectAnswer(_Data.FindRecord("AgendaAttachment", "agendaAttachmentId", Argument(p, "agendaAttachmentId")))
             Case "GartaNia_Fundamentals_Provider_AgendaAttachment_LoadByAgendaItemId"
-                Return ListAnswer(_Data.Records("AgendaAttachment").Where(Function(a) Attr(a, "agendaItemId") = P_(p, "agendaItemId")).OrderBy(Function(a) CInt(If(Attr(a, "sorting") = "", "0", Attr(a, "sorting")))))
+                Return ListAnswer(_Data.Records("AgendaAttachment").Where(Function(a) Attr(a, "agendaItemId") = Argument(p, "agendaItemId")).OrderBy(Function(a) CInt(If(Attr(a, "sorting") = "", "0", Attr(a, "sorting")))))
             ' ---- the journal: the files and documents filed under a journal item ----
             Case "GetOrganizationHierachyByItemId"
                 Return ListAnswer(_Data.Nodes.Where(Function(n) {"File", "Document"}.Contains(n.Name.LocalName) AndAlso
-                    Attr(If(_Data.FindRecord(n.Name.LocalName, "id", Attr(n, "id")), New XElement("none")), "journalItemId") = P_(p, "itemId")).
+                    Attr(If(_Data.FindRecord(n.Name.LocalName, "id", Attr(n, "id")), New XElement("none")), "journalItemId") = Argument(p, "itemId")).
                     Select(Function(n) HierarchyItem(n)).Where(Function(i) i IsNot Nothing))
 
             ' ---- digital post: the shipments a search query finds (who made them, their status, when they started) ----
             Case "LoadSearchQuery"
-                Dim query As XElement = FirstObject(P_(p, "searchQuery"))
+                Dim query As XElement = FirstObject(Argument(p, "searchQuery"))
                 Dim since As DateTime = If(query.Attribute("startedDateFrom") Is Nothing, DateTime.MinValue, DateTime.Parse(Attr(query, "startedDateFrom"), Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.AdjustToUniversal))
                 Dim till As DateTime = If(query.Attribute("startedDateTo") Is Nothing, DateTime.MaxValue, DateTime.Parse(Attr(query, "startedDateTo"), Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.AdjustToUniversal))
                 Return ListAnswer(_Data.Records("Shipment").Where(Function(s) (query.Attribute("userId") Is Nothing OrElse Attr(s, "cBy") = Attr(query, "userId")) AndAlso
@@ -212,37 +212,37 @@ Partial Public Class JobHandler
                     DateTime.Parse(Attr(s, "c"), Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.AdjustToUniversal) >= since AndAlso
                     DateTime.Parse(Attr(s, "c"), Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.AdjustToUniversal) <= till))
             Case "LoadMessagesByShipmentId"
-                Return ListAnswer(_Data.Records("Message").Where(Function(m) Attr(m, "shId") = P_(p, "shI")))
+                Return ListAnswer(_Data.Records("Message").Where(Function(m) Attr(m, "shId") = Argument(p, "shI")))
             Case "LoadShipmentById"
-                Return ObjectAnswer(_Data.FindRecord("Shipment", "id", P_(p, "id")))
+                Return ObjectAnswer(_Data.FindRecord("Shipment", "id", Argument(p, "id")))
             Case "LoadMessageById"
-                Return ObjectAnswer(_Data.FindRecord("Message", "id", P_(p, "id")))
+                Return ObjectAnswer(_Data.FindRecord("Message", "id", Argument(p, "id")))
             Case "RetryShipmentMessages"
                 ' The failed messages of the shipment go to the post service again.
-                Dim failed As List(Of XElement) = _Data.Records("Message").Where(Function(m) Attr(m, "shId") = P_(p, "shipmentId") AndAlso (MessageStatus(m) And MESSAGE_FAILED) <> 0).ToList()
+                Dim failed As List(Of XElement) = _Data.Records("Message").Where(Function(m) Attr(m, "shId") = Argument(p, "shipmentId") AndAlso (MessageStatus(m) And MESSAGE_FAILED) <> 0).ToList()
                 failed.ForEach(AddressOf SendByPost)
                 Return String.Empty
             Case "RetryMessage"
-                Dim message As XElement = _Data.FindRecord("Message", "id", P_(p, "id"))
+                Dim message As XElement = _Data.FindRecord("Message", "id", Argument(p, "id"))
                 If message IsNot Nothing Then SendByPost(message)
                 Return String.Empty
 
             ' ---- the journal's items (taxonomy items: a topic may be chosen for a file or document, a folder holds topics) ----
             Case "Taxonomy_Save"
-                Dim saved As New XElement("TaxonomyItem", New XAttribute("id", P_(p, "id")), New XAttribute("parentId", P_(p, "parentId")),
-                    New XAttribute("alias", P_(p, "sAlias")), New XAttribute("displayName", P_(p, "displayName")), New XAttribute("description", P_(p, "description")),
-                    New XAttribute("selectionAllowed", P_(p, "selectionAllowed")), New XAttribute("synchronizeSource", P_(p, "synchronizeSource")),
-                    New XAttribute("synchronizeIdentifier", P_(p, "synchronizeIdentifier")))
+                Dim saved As New XElement("TaxonomyItem", New XAttribute("id", Argument(p, "id")), New XAttribute("parentId", Argument(p, "parentId")),
+                    New XAttribute("alias", Argument(p, "sAlias")), New XAttribute("displayName", Argument(p, "displayName")), New XAttribute("description", Argument(p, "description")),
+                    New XAttribute("selectionAllowed", Argument(p, "selectionAllowed")), New XAttribute("synchronizeSource", Argument(p, "synchronizeSource")),
+                    New XAttribute("synchronizeIdentifier", Argument(p, "synchronizeIdentifier")))
                 Return SaveRecord(saved, "TaxonomyItem", "id").ToString()
             Case "Taxonomy_LoadById"
-                Return ObjectAnswer(_Data.FindRecord("TaxonomyItem", "id", P_(p, "itemId")))
+                Return ObjectAnswer(_Data.FindRecord("TaxonomyItem", "id", Argument(p, "itemId")))
             Case "Taxonomy_CheckName"
                 ' True when no other item under the same parent has the name or the alias.
-                Return (Not _Data.Records("TaxonomyItem").Any(Function(i) Attr(i, "id") <> P_(p, "itemId") AndAlso Attr(i, "parentId") = P_(p, "parentId") AndAlso
-                    (String.Equals(Attr(i, "displayName"), P_(p, "name"), StringComparison.OrdinalIgnoreCase) OrElse (P_(p, "alias") <> "" AndAlso Attr(i, "alias") = P_(p, "alias"))))).ToString()
+                Return (Not _Data.Records("TaxonomyItem").Any(Function(i) Attr(i, "id") <> Argument(p, "itemId") AndAlso Attr(i, "parentId") = Argument(p, "parentId") AndAlso
+                    (String.Equals(Attr(i, "displayName"), Argument(p, "name"), StringComparison.OrdinalIgnoreCase) OrElse (Argument(p, "alias") <> "" AndAlso Attr(i, "alias") = Argument(p, "alias"))))).ToString()
             Case "Taxonomy_Delete"
                 ' The item and the items below it.
-                Dim ids As New HashSet(Of String) From {P_(p, "itemId")}
+                Dim ids As New HashSet(Of String) From {Argument(p, "itemId")}
                 Dim found As Integer
                 Do
                     found = ids.Count
@@ -254,14 +254,14 @@ Partial Public Class JobHandler
 
             ' ---- signing: the envelopes sent for signing (the signing service keeps their signers and documents) ----
             Case "Envelope_Save"
-                Dim envelope As XElement = FirstObject(P_(p, "envelope"))
+                Dim envelope As XElement = FirstObject(Argument(p, "envelope"))
                 If Attr(envelope, "internalEnvelopeId") = "" OrElse Attr(envelope, "internalEnvelopeId") = "0" Then
                     envelope.SetAttributeValue("createdById", userId)
                     envelope.SetAttributeValue("created", DateTime.UtcNow.ToString("u"))
                 End If
                 Return SaveRecord(New XElement("Envelope", envelope.Attributes(), envelope.Elements()), "Envelope", "internalEnvelopeId").ToString()
             Case "Envelope_LoadById"
-                Return ObjectAnswer(_Data.FindRecord("Envelope", "internalEnvelopeId", P_(p, "internalEnvelopeId")))
+                Return ObjectAnswer(_Data.FindRecord("Envelope", "internalEnvelopeId", Argument(p, "internalEnvelopeId")))
             Case "Envelope_LoadActive"
                 ' Created and running envelopes.
                 Return ListAnswer(_Data.Records("Envelope").Where(Function(e) {"0", "1"}.Contains(Attr(e, "status"))))
@@ -270,16 +270,16 @@ Partial Public Class JobHandler
             Case "ExternalPublish_Sites_LoadAll"
                 Return ListAnswer(_Data.Records("ExternalPublishSite"))
             Case "ExternalPublishSite_LoadById"
-                Return ObjectAnswer(_Data.FindRecord("ExternalPublishSite", "externalPublishSiteId", P_(p, "id")))
+                Return ObjectAnswer(_Data.FindRecord("ExternalPublishSite", "externalPublishSiteId", Argument(p, "id")))
             Case "ExternalPublishedElement_Publish"
-                Return ObjectAnswer(PublishOnSite(P_(p, "itemId"), P_(p, "itemTableId"), P_(p, "externalPublishSiteId"), FirstObject(P_(p, "externalPublishNode")), user))
+                Return ObjectAnswer(PublishOnSite(Argument(p, "itemId"), Argument(p, "itemTableId"), Argument(p, "externalPublishSiteId"), FirstObject(Argument(p, "externalPublishNode")), user))
             Case "ExternalPublishedElement_LoadAll", "ExternalPublishedElement_LoadFiltered"
                 Return ListAnswer(_Data.Records("ExternalPublishedElement"))
             Case "ExternalPublishedElement_LoadByRecordId"
-                Return ListAnswer(_Data.Records("ExternalPublishedElement").Where(Function(e) Attr(e, "recordId") = P_(p, "recordId") AndAlso Attr(e, "tableId") = P_(p, "tableId")))
+                Return ListAnswer(_Data.Records("ExternalPublishedElement").Where(Function(e) Attr(e, "recordId") = Argument(p, "recordId") AndAlso Attr(e, "tableId") = Argument(p, "tableId")))
             Case "ExternalPublishedElement_Republish"
                 ' The document's current content replaces the file on the site; the element is published anew.
-                Dim element As XElement = _Data.FindRecord("ExternalPublishedElement", "externalPublishedElementId", P_(p, "id"))
+                Dim element As XElement = _Data.FindRecord("ExternalPublishedElement", "externalPublishedElementId", Argument(p, "id"))
                 If element Is Nothing Then Return Nothing
                 Dim node As New XElement("ExternalPublishNode", New XAttribute("path", Attr(element, "externalPublishNode")), New XAttribute("name", Attr(element, "remoteParentName")))
                 Dim republished As XElement = PublishOnSite(Attr(element, "recordId"), Attr(element, "tableId"), Attr(element, "externalPublishSiteId"), node, user)
@@ -288,7 +288,7 @@ Partial Public Class JobHandler
                 Return ObjectAnswer(republished)
             Case "ExternalPublishedElement_Unpublish"
                 ' The file leaves the site, the element the list.
-                Dim element As XElement = _Data.FindRecord("ExternalPublishedElement", "externalPublishedElementId", P_(p, "id"))
+                Dim element As XElement = _Data.FindRecord("ExternalPublishedElement", "externalPublishedElementId", Argument(p, "id"))
                 If element IsNot Nothing Then
                     IO.File.Delete(Attr(element, "location"))
                     element.Remove()
@@ -495,9 +495,9 @@ Partial Public Class JobHandler
     ''' levels of other trees.
     ''' </summary>
     Private Function JournalTreeLevel(ByVal p As Dictionary(Of String, String)) As IEnumerable(Of XElement)
-        Dim parentType As Integer = CInt(P_(p, "parentType"))
+        Dim parentType As Integer = CInt(Argument(p, "parentType"))
         If parentType <> NODETYPE_JOURNAL_TOP AndAlso parentType <> NODETYPE_JOURNAL_ITEM Then Return Nothing
-        Dim parentId As String = If(parentType = NODETYPE_JOURNAL_TOP, "0", P_(p, "parentId"))
+        Dim parentId As String = If(parentType = NODETYPE_JOURNAL_TOP, "0", Argument(p, "parentId"))
         Dim items As List(Of XElement) = _Data.Records("TaxonomyItem").ToList()
         Return items.Where(Function(i) Attr(i, "parentId") = parentId).Select(Function(i) New XElement("JournalItemNode",
             New XAttribute("id", Attr(i, "id")), New XAttribute("name", Attr(i, "displayName")), New XAttribute("alias", Attr(i, "alias")),

@@ -16,19 +16,19 @@ Partial Public Class JobHandler
                                   Join workflow In Workflows() On Attr(relation, "workflowId") Equals Attr(workflow, "workflowId")
                                   Select WithRelationType(workflow, Attr(relation, "type")))
             Case "AlertMarkDesktopAsViewed"
-                Dim alert As XElement = _Data.FindRecord("AlertNotification", "alertId", P_(p, "alertId"))
+                Dim alert As XElement = _Data.FindRecord("AlertNotification", "alertId", Argument(p, "alertId"))
                 If alert IsNot Nothing Then
                     alert.SetAttributeValue("desktopViewed", DateTime.UtcNow.ToString("u"))
                     _Data.Save()
                 End If
                 Return String.Empty
             Case "Taxonomy_InUse"
-                Return _Data.Records("TaxonomySelection").Any(Function(s) Attr(s, "journalItemId") = P_(p, "itemId")).ToString()
+                Return _Data.Records("TaxonomySelection").Any(Function(s) Attr(s, "journalItemId") = Argument(p, "itemId")).ToString()
             Case "User_SaveSID"
                 ' The client's log-out clears the Windows account's SID kept for the user.
-                Dim user As XElement = _Data.FindUser("userId", P_(p, "userId"))
+                Dim user As XElement = _Data.FindUser("userId", Argument(p, "userId"))
                 If user IsNot Nothing Then
-                    user.SetAttributeValue("sid", P_(p, "sid"))
+                    user.SetAttributeValue("sid", Argument(p, "sid"))
                     _Data.Save()
                 End If
                 Return String.Empty

@@ -12,10 +12,10 @@ Partial Public Class JobHandler
         Select Case name
             Case "TaskList_CheckName"
                 ' True when no other list has the name.
-                Return (Not _Data.Records("TaskList").Any(Function(l) Attr(l, "taskListId") <> P_(p, "taskListId") AndAlso String.Equals(Attr(l, "name"), P_(p, "name"), StringComparison.OrdinalIgnoreCase))).ToString()
+                Return (Not _Data.Records("TaskList").Any(Function(l) Attr(l, "taskListId") <> Argument(p, "taskListId") AndAlso String.Equals(Attr(l, "name"), Argument(p, "name"), StringComparison.OrdinalIgnoreCase))).ToString()
             Case "TaskList_InUse"
                 ' In use while a task is in the list.
-                Return Notifications().Any(Function(n) Attr(n, "taskListId") = P_(p, "taskListId")).ToString()
+                Return Notifications().Any(Function(n) Attr(n, "taskListId") = Argument(p, "taskListId")).ToString()
         End Select
         Return Nothing
     End Function
@@ -25,10 +25,10 @@ Partial Public Class JobHandler
     ''' Nothing when the level asked is not one of task lists.
     ''' </summary>
     Private Function TaskListTreeLevel(ByVal p As Dictionary(Of String, String)) As IEnumerable(Of XElement)
-        If P_(p, "nodeType") <> NODETYPE_TASKLIST Then Return Nothing
+        If Argument(p, "nodeType") <> NODETYPE_TASKLIST Then Return Nothing
         Return _Data.Records("TaskList").Select(Function(l) New XElement("TaskListNode",
             New XAttribute("id", Attr(l, "taskListId")), New XAttribute("name", Attr(l, "name")),
-            New XAttribute("parent", P_(p, "parentId")), New XAttribute("parentNodeType", P_(p, "parentType")), New XAttribute("nodeType", NODETYPE_TASKLIST),
+            New XAttribute("parent", Argument(p, "parentId")), New XAttribute("parentNodeType", Argument(p, "parentType")), New XAttribute("nodeType", NODETYPE_TASKLIST),
             New XAttribute("hasChildren", "0"), New XAttribute("inUseByNotifications", If(Notifications().Any(Function(n) Attr(n, "taskListId") = Attr(l, "taskListId")), "1", "0")))).ToList()
     End Function
 

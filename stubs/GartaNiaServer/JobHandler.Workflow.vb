@@ -14,38 +14,38 @@ Partial Public Class JobHandler
             Case "Workflow_LoadAll"
                 Return ListAnswer(Workflows())
             Case "Workflow_LoadByTableId"
-                Return ListAnswer(Workflows().Where(Function(w) CStr(w.Attribute("tableId")) = P_(p, "tableId")))
+                Return ListAnswer(Workflows().Where(Function(w) CStr(w.Attribute("tableId")) = Argument(p, "tableId")))
             Case "Workflow_LoadById"
-                Return ObjectAnswer(_Data.FindRecord("Workflow", "workflowId", P_(p, "id")))
+                Return ObjectAnswer(_Data.FindRecord("Workflow", "workflowId", Argument(p, "id")))
             Case "Workflow_Save"
-                Return SaveWorkflow(FirstObject(P_(p, "workflow")), caller).ToString()
+                Return SaveWorkflow(FirstObject(Argument(p, "workflow")), caller).ToString()
 
             ' ---- versions, newest (highest version number) first ----
             Case "GetWorkflowVersionsByWorkflowId"
-                Return ListAnswer(VersionsOf(P_(p, "workflowId")))
+                Return ListAnswer(VersionsOf(Argument(p, "workflowId")))
             Case "GetLatestWorkflowVersionByIdWorkflowId"
-                Return ObjectAnswer(VersionsOf(P_(p, "workflowId")).FirstOrDefault())
+                Return ObjectAnswer(VersionsOf(Argument(p, "workflowId")).FirstOrDefault())
             Case "GetLatestWorkflowPublishVersionByIdWorkflowId"
-                Return ObjectAnswer(VersionsOf(P_(p, "workflowId")).FirstOrDefault(Function(v) IsTrue(v, "published")))
+                Return ObjectAnswer(VersionsOf(Argument(p, "workflowId")).FirstOrDefault(Function(v) IsTrue(v, "published")))
             Case "GetWorkflowVersionById"
-                Return ObjectAnswer(_Data.FindRecord("WorkflowVersion", "workflowVersionId", P_(p, "id")))
+                Return ObjectAnswer(_Data.FindRecord("WorkflowVersion", "workflowVersionId", Argument(p, "id")))
             Case "SaveWorkflowVersion"
-                Return SaveWorkflowVersion(FirstObject(P_(p, "workflowVersion")), caller).ToString()
+                Return SaveWorkflowVersion(FirstObject(Argument(p, "workflowVersion")), caller).ToString()
 
             ' ---- the properties and methods of a version ----
             Case "WorkflowVersionProperty_LoadByWrokflowVersion"
-                Return ListAnswer(_Data.Records("WorkflowVersionProperty").Where(Function(r) CStr(r.Attribute("workflowVersionId")) = P_(p, "workflowVersionId")))
+                Return ListAnswer(_Data.Records("WorkflowVersionProperty").Where(Function(r) CStr(r.Attribute("workflowVersionId")) = Argument(p, "workflowVersionId")))
             Case "WorkflowVersionProperty_Save"
-                Return SaveVersionPart(FirstObject(P_(p, "workflowVersionProperty")), "workflowVersionPropertyId").ToString()
+                Return SaveVersionPart(FirstObject(Argument(p, "workflowVersionProperty")), "workflowVersionPropertyId").ToString()
             Case "WorkflowVersionProperty_Delete"
-                DeleteRecord("WorkflowVersionProperty", "workflowVersionPropertyId", P_(p, "id"))
+                DeleteRecord("WorkflowVersionProperty", "workflowVersionPropertyId", Argument(p, "id"))
                 Return String.Empty
             Case "GetWorkflowVersionMethodListByWorkflowVersionId"
-                Return ListAnswer(_Data.Records("WorkflowVersionMethod").Where(Function(r) CStr(r.Attribute("workflowVersionId")) = P_(p, "workflowVersionId")))
+                Return ListAnswer(_Data.Records("WorkflowVersionMethod").Where(Function(r) CStr(r.Attribute("workflowVersionId")) = Argument(p, "workflowVersionId")))
             Case "SaveWorkflowVersionMethod"
-                Return SaveVersionPart(FirstObject(P_(p, "workflowVersionMethod")), "workflowVersionMethodId").ToString()
+                Return SaveVersionPart(FirstObject(Argument(p, "workflowVersionMethod")), "workflowVersionMethodId").ToString()
             Case "DeleteWorkflowVersionMethod"
-                DeleteRecord("WorkflowVersionMethod", "workflowVersionMethodId", P_(p, "id"))
+                DeleteRecord("WorkflowVersionMethod", "workflowVersionMethodId", Argument(p, "id"))
                 Return String.Empty
         End Select
         Return Nothing

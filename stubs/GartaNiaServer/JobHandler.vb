@@ -103,7 +103,7 @@ Partial Public Class JobHandler
     ''' The client's log-out logs the user's LoggedOut action (LogEntry.ActionType 26): its sessions end.
     ''' </summary>
     Private Shared Function IsLogOut(ByVal p As Dictionary(Of String, String)) As Boolean
-        Return CStr(FirstObject(P_(p, "logEntry")).Attribute("actionId")) = LOG_ACTION_LOGGED_OUT.ToString()
+        Return CStr(FirstObject(Argument(p, "logEntry")).Attribute("actionId")) = LOG_ACTION_LOGGED_OUT.ToString()
     End Function
 
     Private Sub EndSessions(ByVal caller As CallContext)
@@ -143,42 +143,42 @@ Partial Public Class JobHandler
         Select Case name
             ' ---- login and the current user ----
             Case "User_LoadByAccountAndDomainAndPassword"
-                Return ObjectAnswer(_Data.FindUserByPassword(P_(p, "userAccount"), P_(p, "domain"), P_(p, "password")))
+                Return ObjectAnswer(_Data.FindUserByPassword(Argument(p, "userAccount"), Argument(p, "domain"), Argument(p, "password")))
             Case "User_LoadById"
-                Return ObjectAnswer(_Data.FindUser("userId", P_(p, "userId")))
+                Return ObjectAnswer(_Data.FindUser("userId", Argument(p, "userId")))
             Case "User_LoadByAccount"
                 ' By account alone (userAccount), or by account and domain (JobHandler.Addin.vb).
-                If p.ContainsKey("account") Then Return ObjectAnswer(FindUserByAccountAndDomain(P_(p, "account"), P_(p, "domain")))
-                Return ObjectAnswer(_Data.FindUser("account", P_(p, "userAccount")))
+                If p.ContainsKey("account") Then Return ObjectAnswer(FindUserByAccountAndDomain(Argument(p, "account"), Argument(p, "domain")))
+                Return ObjectAnswer(_Data.FindUser("account", Argument(p, "userAccount")))
             Case "User_LoadBySID"
-                Return ObjectAnswer(_Data.FindUser("sid", P_(p, "sid")))
+                Return ObjectAnswer(_Data.FindUser("sid", Argument(p, "sid")))
             Case "User_SetPassword"
-                Return If(_Data.SetPassword(P_(p, "userId"), P_(p, "password")), P_(p, "userId"), "0")
+                Return If(_Data.SetPassword(Argument(p, "userId"), Argument(p, "password")), Argument(p, "userId"), "0")
             Case "User_UpdateUserLanguage"
-                Dim user As XElement = _Data.FindUser("userId", P_(p, "userId"))
+                Dim user As XElement = _Data.FindUser("userId", Argument(p, "userId"))
                 If user Is Nothing Then Return String.Empty
-                user.SetAttributeValue("language", P_(p, "language"))
-                user.SetAttributeValue("isDefinedBySetting", P_(p, "isDefinedBySetting"))
+                user.SetAttributeValue("language", Argument(p, "language"))
+                user.SetAttributeValue("isDefinedBySetting", Argument(p, "isDefinedBySetting"))
                 _Data.Save()
                 Return String.Empty
             Case "General_CheckUserLanguage"
-                Dim user As XElement = _Data.FindUser("userId", P_(p, "userId"))
+                Dim user As XElement = _Data.FindUser("userId", Argument(p, "userId"))
                 Return If(user Is Nothing, String.Empty, If(CStr(user.Attribute("language")), String.Empty))
 
             ' ---- settings, among them the licence record ----
             Case "Setting_LoadById"
-                Return ObjectAnswer(_Data.FindSetting(CInt(P_(p, "settingId"))))
+                Return ObjectAnswer(_Data.FindSetting(CInt(Argument(p, "settingId"))))
             Case "Setting_GetValueStringsNew"
                 Return "<object>" & ListAnswer(_Data.SettingValues) & "</object>"
             Case "Setting_Save"
-                Return _Data.SaveSetting(FirstObject(P_(p, "setting"))).ToString()
+                Return _Data.SaveSetting(FirstObject(Argument(p, "setting"))).ToString()
 
             ' ---- licence seats and the active users window: other users' sessions used within the last minutes ----
             Case "GetCountOtherActiveUser", "Invariant_GetCountOtherActiveUsers"
                 Dim since As DateTime = DateTime.Now.AddMinutes(-ACTIVE_SESSION_MINUTES)
                 ' A user counts once, however many sessions it holds (each clone of a client's
                 ' provider opens a session of its own); the asking user's sessions count not at all.
-                Return _Sessions.Where(Function(s) s.Value >= since AndAlso Not String.Equals(s.Key, P_(p, "guid"), StringComparison.OrdinalIgnoreCase) AndAlso _SessionUsers(s.Key) <> caller.UserName.ToLowerInvariant()).
+                Return _Sessions.Where(Function(s) s.Value >= since AndAlso Not String.Equals(s.Key, Argument(p, "guid"), StringComparison.OrdinalIgnoreCase) AndAlso _SessionUsers(s.Key) <> caller.UserName.ToLowerInvariant()).
                     Select(Function(s) _SessionUsers(s.Key)).Distinct().Count().ToString()
 
             ' ---- the organisation tree, files and documents ----
@@ -196,19 +196,19 @@ Partial Public Class JobHandler
                 ' A level of the templates (nodeType Template) holds the template documents too.
                 ' The favourites node holds the caller's favourite folders (JobHandler.Shortcuts.vb).
                 ' The top level holds the daily mail root as the licence allows (JobHandler.DailyMail.vb).
-                Return ListAnswer(WithDailyMailRoot(WithFavouriteFolders(TreeLevel(CInt(P_(p, "parentId")), CInt(P_(p, "parentType")), P_(p, "showDocuments") = "1" OrElse P_(p, "nodeType") = NODETYPE_TEMPLATE), p, caller)))
+                Return ListAnswer(WithDailyMailRoot(WithFavouriteFolders(TreeLevel(CInt(Argument(p, "parentId")), CInt(Argument(p, "parentType")), Argument(p, "showDocuments") = "1" OrElse Argument(p, "nodeType") = NODETYPE_TEMPLATE), p, caller)))
             Case "NodeBase_LoadByIdAndType"
-                Return ObjectAnswer(WithHasChildren(_Data.Nodes.FirstOrDefault(Function(n) CStr(n.Attribute("id")) = P_(p, "id") AndAlso CStr(n.Attribute("nodeType")) = P_(p, "nodeType")), True))
+                Return ObjectAnswer(WithHasChildren(_Data.Nodes.FirstOrDefault(Function(n) CStr(n.Attribute("id")) = Argument(p, "id") AndAlso CStr(n.Attribute("nodeType")) = Argument(p, "nodeType")), True))
             Case "OrganizationalUnitLoadById"
-                Return ObjectAnswer(_Data.FindRecord("OrganizationalUnit", "id", P_(p, "organizationalUnitId")))
+                Return ObjectAnswer(_Data.FindRecord("OrganizationalUnit", "id", Argument(p, "organizationalUnitId")))
             Case "LoadByIdOUFolder"
-                Return ObjectAnswer(_Data.FindRecord("OUFolder", "id", P_(p, "ouFolderId")))
+                Return ObjectAnswer(_Data.FindRecord("OUFolder", "id", Argument(p, "ouFolderId")))
             Case "LoadFileById"
-                Return ObjectAnswer(_Data.FindRecord("File", "id", P_(p, "id")))
+                Return ObjectAnswer(_Data.FindRecord("File", "id", Argument(p, "id")))
             Case "LoadDocumentById"
-                Return ObjectAnswer(_Data.FindRecord("Document", "id", P_(p, "id")))
+                Return ObjectAnswer(_Data.FindRecord("Document", "id", Argument(p, "id")))
             Case "DocumentVersion_LoadLatest"
-                Return ObjectAnswer(_Data.Records("DocumentVersion").Where(Function(v) CStr(v.Attribute("documentId")) = P_(p, "documentId")).
+                Return ObjectAnswer(_Data.Records("DocumentVersion").Where(Function(v) CStr(v.Attribute("documentId")) = Argument(p, "documentId")).
                                     OrderByDescending(Function(v) CInt(If(CStr(v.Attribute("majorVersion")), "0"))).
                                     ThenByDescending(Function(v) CInt(If(CStr(v.Attribute("minorVersion")), "0"))).FirstOrDefault())
 
@@ -390,7 +390,7 @@ Partial Public Class JobHandler
 
             ' ---- the client's exception log ----
             Case "LogException_Save"
-                Dim entry As XElement = FirstObject(P_(p, "logException"))
+                Dim entry As XElement = FirstObject(Argument(p, "logException"))
                 Dim id As Integer = _Data.Records(entry.Name.LocalName).Count() + 1
                 entry.SetAttributeValue("id", id)
                 _Data.AddRecord(entry)
@@ -459,7 +459,7 @@ Partial Public Class JobHandler
     ''' A parameter the job needs; missing, it is the same error the server's own request reader
     ''' gives.
     ''' </summary>
-    Private Shared Function P_(ByVal p As Dictionary(Of String, String), ByVal name As String) As String
+    Private Shared Function Argument(ByVal p As Dictionary(Of String, String), ByVal name As String) As String
         Dim value As String = Nothing
         If Not p.TryGetValue(name, value) Then Throw New ArgumentException("Missing argument in web service call.", name)
         Return value
