@@ -761,8 +761,7 @@ Namespace DevComponents.DotNetBar
         End Sub
 
         Friend Overrides Function CreateMenuItem() As ToolStripItem
-            Dim mi = DirectCast(MyBase.CreateMenuItem(), ToolStripMenuItem)
-            Return mi
+            Return MyBase.CreateMenuItem()
         End Function
 
         ''' <summary>In a menu, the container's shown items take its place.</summary>
