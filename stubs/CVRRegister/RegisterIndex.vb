@@ -101,7 +101,7 @@ Public Class RegisterIndex
     End Function
 
     Private Shared Function SameValue(found As JToken, wanted As JToken) As Boolean
-        Return String.Equals(CStr(found.ToString()), CStr(wanted.ToString()), StringComparison.OrdinalIgnoreCase)
+        Return String.Equals(found.ToString(), wanted.ToString(), StringComparison.OrdinalIgnoreCase)
     End Function
 
     ''' <summary>
