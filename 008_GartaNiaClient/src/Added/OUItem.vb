@@ -74,7 +74,7 @@ Namespace UserInterface.OU
         Public Property IsUsedAsLetterMergeSource As Boolean
         Public Property UseAsSource As Boolean
         Public Property IsInProcessSigning As Boolean
-        Public Property CertifiedBySigning As SigningEnums.SigningType = CType(-1, SigningEnums.SigningType)
+        Public Property CertifiedBySigning As SigningEnums.SigningType = SigningEnums.SigningType.NotDefined
         Public Property SigningRoleTypeId As Integer
         Public Property SkipSigningMarkerEditor As Boolean
         Public Property SkipRequestSigningForm As Boolean

@@ -134,7 +134,7 @@ Namespace UserInterface
             Get
                 If _Meetings.Visible AndAlso SelectedMeeting IsNot Nothing Then Return Fundamentals.Enums.AgendaObjectType.Meeting
                 Dim node As Fundamentals.Model.Nodes.NodeBase = SelectedTreeExplorerNode
-                If node Is Nothing Then Return CType(-1, Fundamentals.Enums.AgendaObjectType)
+                If node Is Nothing Then Return Fundamentals.Enums.AgendaObjectType.Unknown
                 Return Fundamentals.Enums.Convert.NodeTypeToAgendaObjectType(node.NodeType)
             End Get
         End Property

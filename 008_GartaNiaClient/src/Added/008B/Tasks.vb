@@ -159,7 +159,7 @@ Namespace UserInterface.Task
             If provider Is Nothing Then Return
             Dim selectedIds As List(Of Integer) = _Tasks.SelectedItems.Select(Function(n) n.NotificationId).ToList()
             _Tasks.SetItems(Fundamentals.Model.Notification.Notification.LoadAllByList(provider, TaskListId, Fundamentals.Model.Notification.Notification.NotificationType.TaskNotification,
-                                                                                      TaskFilter.Filter, CType(0, Fundamentals.Enums.TableId), 0))
+                                                                                      TaskFilter.Filter, Fundamentals.Enums.TableId.None, 0))
             If NeedSetMovedTasksSelected OrElse selectedIds.Count > 0 Then
                 For Each id As Integer In selectedIds
                     _Tasks.SelectNotificationById(id)
@@ -229,7 +229,7 @@ Namespace UserInterface.Task
             Dim provider As Fundamentals.Model.Provider = Common.MyApplication.Provider
             If provider Is Nothing Then Return
             Dim lists As HashSet(Of Integer) = New HashSet(Of Integer)(TaskListIdList.Split(";"c).Where(Function(s) IsNumeric(s)).Select(Function(s) CInt(s)))
-            Dim tasks As IEnumerable(Of Fundamentals.Model.Notification.Notification) = Fundamentals.Model.Notification.Notification.LoadAllByType(provider, Fundamentals.Model.Notification.Notification.NotificationType.TaskNotification, StatusFilterType, CType(0, Fundamentals.Enums.TableId), 0)
+            Dim tasks As IEnumerable(Of Fundamentals.Model.Notification.Notification) = Fundamentals.Model.Notification.Notification.LoadAllByType(provider, Fundamentals.Model.Notification.Notification.NotificationType.TaskNotification, StatusFilterType, Fundamentals.Enums.TableId.None, 0)
             If lists.Count > 0 Then tasks = tasks.Where(Function(n) lists.Contains(n.TaskListId))
             SetItems(tasks)
         End Sub
