@@ -31,10 +31,11 @@ for i in "${!groups[@]}"; do
     export HOME="$work/$i/home" TMPDIR="$work/$i/tmp" MONO_IOMAP=all
     unset XDG_CONFIG_HOME XDG_DATA_HOME XDG_CACHE_HOME XDG_RUNTIME_DIR
     # The tests begin once the display answers: a first connection refused leaves WinForms unusable in that process.
+    # The display does not reset when its last client leaves, so a program started just then still connects.
     # The group runs in a session of its own; what it leaves running (a stand-in or a program that outlived a runner
     # that crashed) is ended with it, so the output pipe closes.
     {
-      setsid xvfb-run -n $((91 + i)) -s "-screen 0 1280x900x24" sh -c \
+      setsid xvfb-run -n $((91 + i)) -s "-screen 0 1280x900x24 -noreset" sh -c \
         'for n in $(seq 60); do xdotool getmouselocation >/dev/null 2>&1 && break; sleep 0.5; done; exec "$@"' sh \
         mono "$runner" tests/bin/Debug/GartaNia.Tests.exe \
         -noappdomain -parallel none "${filter[@]}" -xml "$work/$i/results.xml" &
