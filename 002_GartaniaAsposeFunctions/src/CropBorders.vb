@@ -34,10 +34,10 @@ Public Class CropBorders
             Dim pixelSize As Integer = data.Stride
             Dim scan0 As IntPtr = data.Scan0
 
-            ' Estimates bytes per pixel from the row stride. For width 100 and stride 300 it gives
-            ' 3. For width 101 and stride 304 (padded to 4 bytes) it gives 3.01, which rounds to
-            ' 3.
-            Dim nOffset As Integer = CInt(data.Stride / lBmpWidth)
+            ' Takes bytes per pixel from the pixel format. Formats of fewer than 3 bytes per pixel
+            ' are left to the GetPixel scan in the caller's fallback.
+            Dim nOffset As Integer = Image.GetPixelFormatSize(objBmp.PixelFormat) \ 8
+            If nOffset < 3 Then Throw New Exception()
             Dim iReadyBytes As Integer = objBmp.Width * objBmp.Height * nOffset
 
             Dim p(iReadyBytes - 1) As [Byte]
@@ -247,7 +247,7 @@ Public Class CropBorders
             If bottom >= sourceBitmap.Height Then bottom = sourceBitmap.Height - 1
             right = right + PaddingRight
             If right >= sourceBitmap.Width Then right = sourceBitmap.Width - 1
-            Dim objRectangle As New Rectangle(left.Value, top.Value, (right - left).Value, (bottom - top).Value)
+            Dim objRectangle As New Rectangle(left.Value, top.Value, (right - left + 1).Value, (bottom - top + 1).Value)
             ' Clone keeps the source pixel format. The source bitmap is left unchanged and is
             ' still owned by the caller.
             Return sourceBitmap.Clone(objRectangle, sourceBitmap.PixelFormat)
@@ -271,7 +271,7 @@ Public Class CropBorders
                 If bottom >= sourceBitmap.Height Then bottom = sourceBitmap.Height - 1
                 right = right + PaddingRight
                 If right >= sourceBitmap.Width Then right = sourceBitmap.Width - 1
-                Dim objRectangle As New Rectangle(left.Value, top.Value, (right - left).Value, (bottom - top).Value)
+                Dim objRectangle As New Rectangle(left.Value, top.Value, (right - left + 1).Value, (bottom - top + 1).Value)
                 Return sourceBitmap.Clone(objRectangle, sourceBitmap.PixelFormat)
             Catch e As Exception
                 GC.Collect()
