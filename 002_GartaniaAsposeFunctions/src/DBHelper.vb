@@ -48,11 +48,14 @@ Public Class DBHelper
         Dim command As New SqlCommand("Document_GetThumbnailPathList", objConnection)
         command.Parameters.Add("@DocumentId", SqlDbType.NVarChar, 255).Value = documentId
         command.CommandType = CommandType.StoredProcedure
-        objConnection.Open()
-        ' A DBNull result converts to "".
-        Dim result As String = command.ExecuteScalar().ToString()
-        objConnection.Close()
-        Return result
+        Try
+            objConnection.Open()
+            ' A DBNull result converts to "".
+            Dim result As String = command.ExecuteScalar().ToString()
+            Return result
+        Finally
+            objConnection.Close()
+        End Try
     End Function
 
     Public Shared Function GetPreviewPathList(documentId As Integer) As String
@@ -60,10 +63,13 @@ Public Class DBHelper
         Dim command As New SqlCommand("Document_GetPreviewPathList", objConnection)
         command.Parameters.Add("@DocumentId", SqlDbType.NVarChar, 255).Value = documentId
         command.CommandType = CommandType.StoredProcedure
-        objConnection.Open()
-        Dim result As String = command.ExecuteScalar().ToString()
-        objConnection.Close()
-        Return result
+        Try
+            objConnection.Open()
+            Dim result As String = command.ExecuteScalar().ToString()
+            Return result
+        Finally
+            objConnection.Close()
+        End Try
     End Function
 
     ''' <summary>
