@@ -127,9 +127,9 @@ Public Class DocumentHelper
                    String.IsNullOrEmpty(node.InnerText)
 
         ElseIf fieldType = Fundamentals.Enums.Designer.BaseFieldType.Numeriek_geheel_veld Then
-            ' An empty or non-numeric value makes CType throw. This method has no Try here, so the
-            ' exception reaches the caller.
-            If CType(node.InnerText, Integer) <= 0 Then
+            ' An empty value counts as empty. A non-numeric value makes CType throw. This method
+            ' has no Try here, so the exception reaches the caller.
+            If String.IsNullOrEmpty(node.InnerText) OrElse CType(node.InnerText, Integer) <= 0 Then
                 Return True
             End If
         ElseIf fieldType = Fundamentals.Enums.Designer.BaseFieldType.Datum_veld Then
