@@ -20,13 +20,14 @@ Public Class EmailPropertiesManager
             ' file. The file is loaded again for each empty address, and every empty address
             ' gets the same value.
             If String.IsNullOrEmpty(address) AndAlso msgFilePath <> "" Then
-                Dim message As MapiMessage = MapiMessage.Load(msgFilePath)
+                Using message As MapiMessage = MapiMessage.Load(msgFilePath)
                 For Each namedPropertyVal As MapiNamedProperty In message.NamedProperties.Values
                     If namedPropertyVal.Oom = "InetAcctName" Then
                         address = namedPropertyVal.GetString()
                         Exit For
                     End If
                 Next
+                End Using
             End If
 
             ' Name and address give "Name (addr); ", name only gives "Name; ", and address
