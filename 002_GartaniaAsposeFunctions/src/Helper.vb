@@ -21,15 +21,23 @@ Public Class Helper
 #Region "Public Methods"
     ''' <summary>
     ''' Deletes all files listed in the database for the document, trying each name under both
-    ''' store paths. The first exception silently ends the loop and leaves the remaining names.
+    ''' store paths. A failed delete is ignored and the loop goes on with the remaining names.
     ''' </summary>
     Public Shared Sub DeletePrevThumbnailPreviewFilesFromDocumentStore(webServiceServer As DocumentStoreServiceClient, sourceFile As DocumentToCreateThumbnailPreview)
         Try
             Dim currentFileList As String = DBHelper.GetPreviewPathList(sourceFile.DocumentId) + DBHelper.GetThumbnailPathList(sourceFile.DocumentId)
             ' "a.jpg;b.jpg;" gives "a.jpg" and "b.jpg". Empty entries are dropped.
             For Each item As String In currentFileList.TrimEnd(";".ToCharArray).Split(";".ToCharArray, StringSplitOptions.RemoveEmptyEntries)
-                webServiceServer.DeleteDocument(sourceFile.DocumentStorePath + item)
-                webServiceServer.DeleteDocument(sourceFile.PreviewThumbnailStorePath + item)
+                Try
+                    webServiceServer.DeleteDocument(sourceFile.DocumentStorePath + item)
+                Catch ex As Exception
+                    'Ignore exeption when we try to delete non exsisting file
+                End Try
+                Try
+                    webServiceServer.DeleteDocument(sourceFile.PreviewThumbnailStorePath + item)
+                Catch ex As Exception
+                    'Ignore exeption when we try to delete non exsisting file
+                End Try
             Next
         Catch ex As Exception
             'Ignore exeption when we try to delete non exsisting file
@@ -80,13 +88,16 @@ Public Class Helper
     ''' </summary>
     Public Shared Sub ZoomImageNew(webServiceServer As DocumentStoreServiceClient, srcBitmap As Bitmap, dstFileName As String, size As Size)
         Dim outImg = CType(GartaNia.Fundamentals.Model.Imaging.FitImage(srcBitmap, size, GartaNia.Fundamentals.Model.Imaging.ImageFitOptions.Stretch), Bitmap)
-        CreateDestinationFolder(webServiceServer, dstFileName)
-        Dim ms As System.IO.MemoryStream = New System.IO.MemoryStream
-        outImg.Save(ms, System.Drawing.Imaging.ImageFormat.Jpeg)
-        If ms IsNot Nothing Then
-            webServiceServer.SaveFile(ms.ToArray, dstFileName)
-        End If
-        outImg.Dispose()
+        Try
+            CreateDestinationFolder(webServiceServer, dstFileName)
+            Dim ms As System.IO.MemoryStream = New System.IO.MemoryStream
+            outImg.Save(ms, System.Drawing.Imaging.ImageFormat.Jpeg)
+            If ms IsNot Nothing Then
+                webServiceServer.SaveFile(ms.ToArray, dstFileName)
+            End If
+        Finally
+            outImg.Dispose()
+        End Try
     End Sub
 #End Region
 
