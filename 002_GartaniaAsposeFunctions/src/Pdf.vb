@@ -36,7 +36,9 @@ Public Class Pdf
     ''' Clear buffer of pdf protection
     ''' </summary>
     Public Shared Sub ClearBuffer()
-        EncryptedPDFInfoList.Clear()
+        SyncLock EncryptedPDFInfoList
+            EncryptedPDFInfoList.Clear()
+        End SyncLock
     End Sub
 
     Public Shared Function CheckIfPdfIsPasswordProtected(pathToDocument As String, ByRef errorString As String, Optional useBuffer As Boolean = False) As Boolean
@@ -70,7 +72,10 @@ Public Class Pdf
             ' The cache key is the exact path string, compared case-sensitively. Entries never
             ' expire until ClearBuffer is called, so a file changed after it was first checked
             ' keeps its old result.
-            Dim result = EncryptedPDFInfoList.Where(Function(p) p.Key = pathToDocument).FirstOrDefault
+            Dim result As EncryptedPDFInfo = Nothing
+            SyncLock EncryptedPDFInfoList
+                result = EncryptedPDFInfoList.Where(Function(p) p.Key = pathToDocument).FirstOrDefault
+            End SyncLock
             If result IsNot Nothing Then
                 Return result.IsProtected
             End If
@@ -81,21 +86,26 @@ Public Class Pdf
             license.SetLicense("Aspose.Total.lic")
 
             Dim fileInfo As New Aspose.Pdf.Facades.PdfFileInfo
-            fileInfo.BindPdf(pathToDocument)
-            ' Only a file that needs an open password counts as protected. A file encrypted with
-            ' just an owner password returns False.
-            isEncrypted = fileInfo.IsEncrypted AndAlso fileInfo.HasOpenPassword
-            fileInfo.Close()
-            fileInfo.Dispose()
+            Try
+                fileInfo.BindPdf(pathToDocument)
+                ' Only a file that needs an open password counts as protected. A file encrypted with
+                ' just an owner password returns False.
+                isEncrypted = fileInfo.IsEncrypted AndAlso fileInfo.HasOpenPassword
+                fileInfo.Close()
+            Finally
+                fileInfo.Dispose()
+            End Try
             fileInfo = Nothing
 
             If useBuffer Then
-                Dim existing = EncryptedPDFInfoList.Where(Function(p) p.Key = pathToDocument).FirstOrDefault
-                ' Checked again because another call may have added the same path since the lookup
-                ' above. Failed checks are never cached.
-                If existing Is Nothing Then
-                    EncryptedPDFInfoList.Add(New EncryptedPDFInfo(pathToDocument, isEncrypted))
-                End If
+                SyncLock EncryptedPDFInfoList
+                    Dim existing = EncryptedPDFInfoList.Where(Function(p) p.Key = pathToDocument).FirstOrDefault
+                    ' Checked again because another call may have added the same path since the lookup
+                    ' above. Failed checks are never cached.
+                    If existing Is Nothing Then
+                        EncryptedPDFInfoList.Add(New EncryptedPDFInfo(pathToDocument, isEncrypted))
+                    End If
+                End SyncLock
             End If
         Catch ex As Exception
             errorString = ex.ToString
@@ -161,7 +171,7 @@ Public Class Pdf
     End Enum
 
     Public Shared Sub SetPageNumber(sourcePath As String, newFileName As String, pageNumberPosition As PageNumberPositionEnum)
-        Dim doc As New Document(sourcePath)
+        Using doc As New Document(sourcePath)
 
         ' The label receives the total page count as its argument. Numbering starts at 1 on the
         ' first page.
@@ -211,6 +221,7 @@ Public Class Pdf
         Catch
         End Try
         doc.Save(newFileName)
+        End Using
     End Sub
     Public Shared Function GetOptimzationOptions() As OptimizationOptions
         Dim optimizationOptions As New OptimizationOptions
@@ -232,18 +243,21 @@ Public Class Pdf
 
     Public Shared Sub RemovePageNumber(sourcePath As String)
         Try
-            Dim doc As New Document(sourcePath)
+            Using doc As New Document(sourcePath)
 
-            Dim pdfContentEditor As New PdfContentEditor()
-            pdfContentEditor.BindPdf(sourcePath)
+                Using pdfContentEditor As New PdfContentEditor()
+                    pdfContentEditor.BindPdf(sourcePath)
 
 
-            For i = 1 To doc.Pages.Count
-                ' Removes only stamps whose id is Int32.MaxValue, as set by SetPageNumber; other
-                ' stamps stay. Any error is swallowed and the file is overwritten in place.
-                pdfContentEditor.DeleteStampById(i, Int32.MaxValue)
-            Next
-            pdfContentEditor.Save(sourcePath)
+                    For i = 1 To doc.Pages.Count
+                        ' Removes only stamps whose id is Int32.MaxValue, as set by SetPageNumber; other
+                        ' stamps stay. Any error is swallowed and the file is overwritten in place.
+                        pdfContentEditor.DeleteStampById(i, Int32.MaxValue)
+                    Next
+                    doc.Dispose()
+                    pdfContentEditor.Save(sourcePath)
+                End Using
+            End Using
         Catch ex As Exception
 
         End Try

@@ -1270,6 +1270,7 @@ Namespace Aspose.Pdf.Facades
 
     ''' <summary>Removes the page-number stamps that a Document put on a page, by their id.</summary>
     Public Class PdfContentEditor
+        Implements IDisposable
         Private _Pdf As Px.PdfDocument
 
         Public Sub BindPdf(fileName As String)
@@ -1282,6 +1283,11 @@ Namespace Aspose.Pdf.Facades
 
         Public Sub Save(fileName As String)
             _Pdf.Save(fileName)
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            _Pdf?.Dispose()
+            _Pdf = Nothing
         End Sub
     End Class
 
