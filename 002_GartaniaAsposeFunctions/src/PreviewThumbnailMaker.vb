@@ -144,7 +144,7 @@ Public Class PreviewThumbnailMaker
             End Select
 
             ' i is the zero-based source page. firstPictureLeftCroppedPixels counts the pages
-            ' that produced an image and becomes the stored page number.
+            ' that produced an image or failed and becomes the stored page number.
             Dim i As Integer = 0
             ' Templates keep the PageNumberToExtract and UsePageCountLimitation set by the
             ' caller. Otherwise 35 pages give 20 with the limitation on, and 12 pages give 12
@@ -180,6 +180,7 @@ Public Class PreviewThumbnailMaker
                                 Exit Sub
                             End If
                             currentUnprocessedPage = False
+                            sourceFile.CurrentExtractedPageNumber = -1
                             sourceFile.CurrentExtractedPageErrorMessage = String.Empty
                             sourceFile.CurrentExtractedPagePathToPreview = String.Empty
                             sourceFile.CurrentExtractedPagePathToThumbnail = String.Empty
@@ -248,6 +249,10 @@ Public Class PreviewThumbnailMaker
                             ' A failed page is recorded on its own row and the loop goes on
                             ' with the next source page.
                             sourceFile.CurrentExtractedPageErrorMessage = ex.ToString
+                            If sourceFile.CurrentExtractedPageNumber = -1 Then
+                                firstPictureLeftCroppedPixels += 1
+                                sourceFile.CurrentExtractedPageNumber = firstPictureLeftCroppedPixels
+                            End If
                         Finally
                             If vFirstPicture IsNot Nothing Then
                                 vFirstPicture.Dispose()
@@ -271,6 +276,7 @@ Public Class PreviewThumbnailMaker
                             End If
                         End Try
                     End While
+                    sourceFile.CurrentExtractedPageNumber = firstPictureLeftCroppedPixels
             End Select
             If sourceFile.CancelImageExtraction Then
                 Exit Sub
@@ -536,9 +542,11 @@ Public Class PreviewThumbnailMaker
                 ' A copy failure is recorded on the placeholder row instead of being raised.
                 sourceFile.CurrentExtractedPageErrorMessage = ex.ToString
             Finally
-                ' The row is saved even when cancellation exits early, because Exit Sub still
-                ' runs this Finally.
-                DBHelper.SaveDocumentPreviewThumbnailPathes(sourceFile)
+                ' Exit Sub still runs this Finally, so the row is saved only when the run is
+                ' not cancelled.
+                If Not sourceFile.CancelImageExtraction Then
+                    DBHelper.SaveDocumentPreviewThumbnailPathes(sourceFile)
+                End If
             End Try
         End If
     End Sub
