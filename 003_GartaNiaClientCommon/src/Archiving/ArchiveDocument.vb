@@ -116,12 +116,12 @@ Public Class ArchiveDocument
 
                 ' An id of -2 from the create call means the user lacks permission to create
                 ' documents.
-                If document.Id = -2 Then
+                If document IsNot Nothing AndAlso document.Id = -2 Then
                     errorMessage = Label.GetLabel("@General_NoPermissionCreatingDocuments")
                     Return Nothing
                 End If
                 ' Notes are attached only when a real, positive id came back.
-                If document.Id > 0 AndAlso notes IsNot Nothing AndAlso notes.Count > 0 Then
+                If document IsNot Nothing AndAlso document.Id > 0 AndAlso notes IsNot Nothing AndAlso notes.Count > 0 Then
                     For Each note As Model.Note In notes
                         note.RecordId = document.Id
                         If note.RecordId > 0 Then
