@@ -105,6 +105,9 @@ Public Class ArchivingAction
                 ' The new id is stored on the document only when the import succeeded. errorString
                 ' may still hold text from ImportDocument.
                 document.Id = documentId
+                If deleteIfSucceed Then
+                    System.IO.File.Delete(documentFileLocation)
+                End If
             End If
 
         Catch e As Exception
@@ -277,9 +280,13 @@ Public Class ArchivingAction
 
                 Try
 
-                    ' The first item of the unfiltered list carries the import of every composed
+                    ' The first e-mail of the unfiltered list carries the import of every composed
                     ' PDF.
-                    Dim item As OutlookDocumentEmail = TryCast(emails(0), OutlookDocumentEmail)
+                    Dim item As OutlookDocumentEmail = Nothing
+                    For Each outlookItem As OutlookItem In emails
+                        item = TryCast(outlookItem, OutlookDocumentEmail)
+                        If item IsNot Nothing Then Exit For
+                    Next
                     For i As Integer = 0 To composePdfObjects.Count - 1
                         ArchivingAction.ArchiveComposePdfObjectByIndex(item, composePdfObjects, i, location, documentTypeId, deleteIfSucceed, resizeImage, resultAskAboutCopyParts)
                     Next
@@ -307,7 +314,7 @@ Public Class ArchivingAction
             If item IsNot Nothing AndAlso item.Email IsNot Nothing Then
                 ' A save-message location always archives the mail. Other locations take it only
                 ' if it has something left to import or a composed PDF to import.
-                If item.Location.IsSaveMessage Then
+                If item.Location IsNot Nothing AndAlso item.Location.IsSaveMessage Then
                     mailList.Add(item)
                 ElseIf item.Email.CountNeedImport > 0 OrElse item.NeedImportComposedPdf Then
                     mailList.Add(item)
@@ -387,10 +394,19 @@ Public Class ArchivingAction
         ' Lets the dialog repaint the item state before the blocking import starts.
         Application.DoEvents()
         Try
-            ' Only a missing or empty object marks the item Failed here. Otherwise result stays
-            ' Success and the item is counted as archived, with details only in importEmailResult.
+            ' A missing or empty object marks the item Failed here. Otherwise result follows the
+            ' worst per-item result recorded in importEmailResult.
             If composePdfObject IsNot Nothing AndAlso Not composePdfObject.IsEmpty Then
                 dummyEmail.ImportComposedPdfItem(Nothing, Nothing, composePdfObject, location, resultAskAboutCopyParts, importEmailResult)
+                If importEmailResult IsNot Nothing Then
+                    For Each resultItem As ImportResultItem In importEmailResult
+                        If resultItem.ImportResult = OutlookDocument.ImportResult.Failure Then
+                            result = OutlookDocument.ImportResult.Failure
+                        ElseIf resultItem.ImportResult = OutlookDocument.ImportResult.Warning AndAlso result <> OutlookDocument.ImportResult.Failure Then
+                            result = OutlookDocument.ImportResult.Warning
+                        End If
+                    Next
+                End If
                 If Not String.IsNullOrEmpty(errorStringArchive) Then
                     errorString = errorStringArchive
                 Else
