@@ -247,6 +247,7 @@ Public Class ArchivingDlg
             workbook.Save(filePath, Aspose.Cells.SaveFormat.Xlsx)
             Process.Start(filePath)
         Catch ex As Exception
+            MyApplication.MsgBox(ex.Message, MsgBoxStyle.Critical, Me.Text, Nothing, "")
             Return False
         End Try
 
@@ -458,15 +459,17 @@ Public Class ArchivingDlg
                         Dim message As String = Label.GetLabel("@Outlook_ErrorArchivingDocument", New String() {StringHelperFunctions.[String].CutLongText(rowItem.Name, 60, "...")})
                         MyApplication.MsgBox(rowItem.ErrorText, MsgBoxStyle.Information, message, Nothing, "")
                     Else
-                        Dim warningForm As New WarningsForm(rowItem)
-                        warningForm.ShowDialog()
+                        Using warningForm As New WarningsForm(rowItem)
+                            warningForm.ShowDialog()
+                        End Using
                     End If
 
                 ElseIf rowItem.State = DocumentEmailState.FinishedWithWarnings Then
                     SetCurrentCursor(Cursors.Default)
 
-                    Dim warningForm As New WarningsForm(rowItem)
-                    warningForm.ShowDialog()
+                    Using warningForm As New WarningsForm(rowItem)
+                        warningForm.ShowDialog()
+                    End Using
                 End If
             End If
         End If
@@ -529,12 +532,13 @@ Public Class ArchivingDlg
                     textColor = e.CellStyle.SelectionForeColor
                     fillColor = e.CellStyle.SelectionBackColor
                 Else
-                    textColor = e.CellStyle.SelectionForeColor
+                    textColor = e.CellStyle.ForeColor
                     fillColor = e.CellStyle.BackColor
                 End If
 
-                Dim backbrush As Brush = New SolidBrush(fillColor)
-                e.Graphics.FillRectangle(backbrush, e.CellBounds)
+                Using backbrush As Brush = New SolidBrush(fillColor)
+                    e.Graphics.FillRectangle(backbrush, e.CellBounds)
+                End Using
 
                 ' Drawing errors are logged instead of thrown, so one bad cell does not stop the
                 ' grid from painting.
@@ -570,7 +574,7 @@ Public Class ArchivingDlg
             Else
                 e.Graphics.DrawImage(item.DocumentEmailImage, x, y, 16, 16)
             End If
-            x = x + item.DocumentEmailImage.Width + GRID_CELL_INNER_PADDING
+            x = x + If(StringHelperFunctionsFW.Text.IsBigFontUsed, 24, item.DocumentEmailImage.Width) + GRID_CELL_INNER_PADDING
 
             TextRenderer.DrawText(e.Graphics, item.DisplayText, Me.Font, New Rectangle(x, y, textBoxItemWidth, e.CellBounds.Height), fcolor, TextFormatFlags.EndEllipsis Or TextFormatFlags.NoPrefix Or TextFormatFlags.PreserveGraphicsClipping)
         End If
