@@ -224,7 +224,7 @@ Namespace Archiving
                     End If
                 End If
                 If res Is Nothing Then
-                    res = Images.GetBitmap(Fundamentals.Enums.Images.Empty, ImageResolution.IR_16x16)
+                    res = Images.GetBitmap(Fundamentals.Enums.Images.Empty, ImageResolution.IR_24x24)
                 End If
                 If Me.DocumentEmail IsNot Nothing AndAlso Me.DocumentEmail.LatestVersion IsNot Nothing AndAlso Me.DocumentEmail(False).HasAttachment = True Then
                     res = Fundamentals.Model.Icon.Icon.CombineTwoImages(res, My.Resources.Element_Attach_16x16, False)
