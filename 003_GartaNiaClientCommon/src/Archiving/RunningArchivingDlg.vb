@@ -14,6 +14,7 @@ Public Class RunningArchivingDlg
     Private _ArchivingDlg As ArchivingDlg
     Private _IsProgressRunning As Boolean
     Private _ActiveForm As Form
+    Private _DialogFailed As Boolean
 
     Private Property List As GartaNiaObjectList(Of OutlookItem)
         Get
@@ -59,13 +60,13 @@ Public Class RunningArchivingDlg
     End Sub
 
     ''' <summary>
-    ''' Blocks with no time limit while ArchivingDlg is Nothing, polling every 10 ms, so updates
-    ''' wait for the dialog instead of being dropped.
+    ''' Blocks while ArchivingDlg is Nothing and its creation has not failed, polling every 10 ms,
+    ''' so updates wait for the dialog instead of being dropped.
     ''' </summary>
     Private Sub CheckWaitConversionDialog()
         ' Conversion dialog is loaded in async manner. So Add() may occure before the form is running.
 
-        While ArchivingDlg Is Nothing
+        While ArchivingDlg Is Nothing AndAlso Not _DialogFailed
             Thread.Sleep(10) ' wait 10 mS for the dialog
         End While
 
@@ -79,9 +80,11 @@ Public Class RunningArchivingDlg
     ''' </summary>
     Private Sub Execute()
         Try
-            ArchivingDlg = New ArchivingDlg(Me.List)
-            ArchivingDlg.ShowDialog()
+            Dim dlg As New ArchivingDlg(Me.List)
+            AddHandler dlg.Shown, Sub(sender, e) ArchivingDlg = dlg
+            dlg.ShowDialog()
         Catch
+            _DialogFailed = True
         End Try
     End Sub
 
@@ -267,6 +270,7 @@ Public Class RunningArchivingDlg
     ''' close worked.
     ''' </summary>
     Public Sub CloseRunningArchivingDlg()
+        Me.CheckWaitConversionDialog()
         ActivateForm()
         Try
             CloseArchivingDlg()
