@@ -72,12 +72,14 @@ Public Class WarningsForm
                     forecolor = e.CellStyle.SelectionForeColor
                     backcolor = e.CellStyle.SelectionBackColor
                 Else
-                    forecolor = e.CellStyle.SelectionForeColor
+                    forecolor = e.CellStyle.ForeColor
                     backcolor = e.CellStyle.BackColor
                 End If
 
                 Dim font As System.Drawing.Font = e.CellStyle.Font
-                e.Graphics.FillRectangle(New SolidBrush(backcolor), e.CellBounds)
+                Using backBrush As New SolidBrush(backcolor)
+                    e.Graphics.FillRectangle(backBrush, e.CellBounds)
+                End Using
                 Dim spacer = 3
                 Dim xOffset = 2
                 If e.ColumnIndex = NameColumn.Index Then
@@ -190,6 +192,7 @@ Public Class WarningsForm
             ' This opens the saved file with its associated application.
             Process.Start(path)
         Catch ex As Exception
+            MyApplication.MsgBox(ex.Message, MsgBoxStyle.Critical, Me.Text, Nothing, "")
             Return False
         End Try
 
