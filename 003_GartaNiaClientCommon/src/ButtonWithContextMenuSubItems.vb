@@ -78,7 +78,9 @@ Public Class ButtonWithContextMenuSubItems
     Private Sub ButtonWithContextMenuSubItems_Paint(sender As Object, e As PaintEventArgs) Handles Me.Paint
         ' Covers the full client area first, so the text, image and arrow are drawn over this
         ' control's own background.
-        e.Graphics.FillRectangle(New SolidBrush(GetBackColor()), 0, 0, Width, Height)
+        Using backBrush As New SolidBrush(GetBackColor())
+            e.Graphics.FillRectangle(backBrush, 0, 0, Width, Height)
+        End Using
 
         ' With an image, it is scaled to 16x16 at x=5 and the text starts at 5+16+2=23. Without
         ' one, the text starts at x=2.
@@ -102,7 +104,9 @@ Public Class ButtonWithContextMenuSubItems
                 Else
                     ' Disabled with no DisabledImage set: a black-and-white copy is made on every
                     ' paint.
-                    e.Graphics.DrawImage(GartaNia.ImageHelperFunctions.Image.ConvertToBlackAndWhite(Image, False), imgX, imgY, imgWidth, imgHeight)
+                    Using grayImage As Image = GartaNia.ImageHelperFunctions.Image.ConvertToBlackAndWhite(Image, False)
+                        e.Graphics.DrawImage(grayImage, imgX, imgY, imgWidth, imgHeight)
+                    End Using
                 End If
             End If
         End If
@@ -123,6 +127,7 @@ Public Class ButtonWithContextMenuSubItems
 
             Dim p3 As Point() = New Point() {buttonPoint, p1, p2}
             e.Graphics.FillPolygon(brush, p3)
+            brush.Dispose()
         End If
     End Sub
 
