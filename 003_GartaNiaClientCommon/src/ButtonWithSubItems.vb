@@ -156,6 +156,7 @@ Public Class ButtonWithSubItems
 
             Dim p3 As Point() = New Point() {buttonPoint, p1, p2}
             e.Graphics.FillPolygon(brush, p3)
+            brush.Dispose()
         End If
     End Sub
 
