@@ -153,7 +153,7 @@ Partial Public Class DecryptDocumentForm
     Private Sub OkButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles OkButton.Click
         If DecryptDocument() Then
             ' The sender's password is stored only after a successful decryption.
-            If CurrentSenderEmailAddress <> "" Then
+            If CurrentSenderEmailAddress <> "" AndAlso Not ImportAsPasswordProtected AndAlso Not String.IsNullOrEmpty(Me.DecryptedPath) Then
                 SavedPassowrdForPDFDecryption.SetSavedPasswordForPdfDecryption(CurrentSenderEmailAddress, Password)
             End If
             Me.DialogResult = System.Windows.Forms.DialogResult.OK
@@ -193,7 +193,7 @@ Partial Public Class DecryptDocumentForm
             If PasswordTextBox.ErrorProvider IsNot Nothing Then PasswordTextBox.ErrorProvider.SetError(PasswordTextBox, Me.ErrorString)
             decryptSucceeded = False
         Else
-            Me.ErrorString = GetLabel("@General_UnableDecryptPDFAttachment " & Me.ErrorString)
+            Me.ErrorString = GetLabel("@General_UnableDecryptPDFAttachment") & " " & Me.ErrorString
             ' Any other failure returns True, so the caller proceeds with an empty
             ' DecryptedPath and the message in ErrorString.
             decryptSucceeded = True
