@@ -117,6 +117,8 @@ Public Class DistributionPane
 
             While (numberOfAttempts < COUNT_ATTEMPT_OF_REFRESH)
                 numberOfAttempts += 1
+                MainListViewEx.Items.Clear()
+                MainListViewEx.Groups.Clear()
                 Try
                     ' Fields load only when the last check reported Available. Any other result
                     ' counts as a failed attempt.
@@ -363,6 +365,7 @@ Public Class DistributionPane
             End If
 
             If waitFinishIs Then RequestOfConnectionCheck = True
+            CheckWebServerBackgroundWorker.WorkerSupportsCancellation = True
             CheckWebServerBackgroundWorker.RunWorkerAsync()
             If waitFinishIs Then ConnectionCheckWaitFinish()
         Finally
@@ -374,9 +377,9 @@ Public Class DistributionPane
     Private Sub CheckWebServerBackgroundWorker_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles CheckWebServerBackgroundWorker.DoWork
         Dim timerCounter As Long = 0
 
-        ' Never returns, so RunWorkerCompleted is never raised. Polling is every 50 ms; a check
+        ' Runs until cancellation is requested when the pane is disposed. Polling is every 50 ms; a check
         ' runs when requested, or every 1200 ticks (1200 × 50 ms = about 60 s).
-        While (True)
+        While Not CheckWebServerBackgroundWorker.CancellationPending
             Thread.Sleep(50)
             timerCounter += 1
 
@@ -386,6 +389,12 @@ Public Class DistributionPane
                 End If
             End If
         End While
+    End Sub
+
+    Private Sub DistributionPane_Disposed(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Disposed
+        If CheckWebServerBackgroundWorker.WorkerSupportsCancellation Then
+            CheckWebServerBackgroundWorker.CancelAsync()
+        End If
     End Sub
 
 #End Region
@@ -501,7 +510,7 @@ Public Class DistributionPane
 
     Private Sub MainListViewEx_MouseHover(sender As Object, e As EventArgs) Handles MainListViewEx.MouseHover
         ' Shown 10 px right and 20 px below the pointer for 2000 ms.
-        Tooltip.Show(Label.GetLabel("@General_UseDoubleClick"), Me.ParentForm, PointToClient(MousePosition).X + 10, PointToClient(MousePosition).Y + 20, 2000)
+        Tooltip.Show(Label.GetLabel("@General_UseDoubleClick"), Me.ParentForm, Me.ParentForm.PointToClient(MousePosition).X + 10, Me.ParentForm.PointToClient(MousePosition).Y + 20, 2000)
     End Sub
 
     Private Tooltip As System.Windows.Forms.ToolTip = New System.Windows.Forms.ToolTip
