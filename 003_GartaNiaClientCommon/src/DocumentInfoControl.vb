@@ -428,20 +428,23 @@ Public Class DocumentInfoControl
     Private Sub FillControlsFromDocumentProperties()
 
         If Me.Document Is Nothing Then Return
-        ' Only the text boxes are muted. The direction and status assignments below do fire their
-        ' handlers, so the lock and version state follow the document's direction.
+        ' Only the text boxes are muted here. The direction and status assignments below fire their
+        ' handlers unless the caller has already muted them, so the lock and version state follow
+        ' the document's direction.
+        Dim eventsWereAllowed As Boolean = EventsAllowed
         EventsAllowed = False
         Try
             DocumentTitleTextBox.Text = Document.Title
             DescriptionTextBox.Text = Document.Description
         Finally
-            EventsAllowed = True
+            EventsAllowed = eventsWereAllowed
         End Try
         If ShowDocumentDirection Then
             DocumentDirectionComboBox.SelectedIndex = Document.DocumentDirectionInt
         End If
         If ShowDocumentStatus Then
-            DocumentStatusComboBox.SelectedItem = Document.Status
+            Dim matchingStatus = DocumentStatusComboBox.Items.OfType(Of Fundamentals.Model.DocumentStatus)().FirstOrDefault(Function(s) s.DocumentStatusId = Document.Status)
+            If matchingStatus IsNot Nothing Then DocumentStatusComboBox.SelectedItem = matchingStatus
         End If
     End Sub
 
@@ -787,7 +790,7 @@ Public Class DocumentInfoControl
             If IsEmptyMandatoryFields Then
                 ErrorProvider.SetError(EditPropertiesButton, GartaNia.Client.Label.GetLabel("@Validation_RequiredFieldsAreNotFilledOut"))
                 result = False
-            Else
+            ElseIf DocumentTitleTextBox.Text.Trim <> "" Then
                 ErrorProvider.SetError(EditPropertiesButton, "")
             End If
 
