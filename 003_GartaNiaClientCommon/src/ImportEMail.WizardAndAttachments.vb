@@ -106,7 +106,7 @@ Partial Public Class ImportEMail
                     End If
 
                     ' Without any document types, neither Next nor Finish may be used.
-                    If WizardPage2.FinishButtonEnabled = DevComponents.DotNetBar.eWizardButtonState.True AndAlso DocumentTypes.Count = 0 Then
+                    If DocumentTypes.Count = 0 Then
                         WizardPage1.NextButtonEnabled = DevComponents.DotNetBar.eWizardButtonState.False
                         WizardPage2.FinishButtonEnabled = DevComponents.DotNetBar.eWizardButtonState.False
                     End If
@@ -245,9 +245,9 @@ Partial Public Class ImportEMail
                 defaultDocumentTypIdToSet = DefaultDocumentTypeId
             End If
 
-            ' This tests DefaultDocumentTypeId even in daily-mail mode, so the daily-mail default
-            ' is applied only when DefaultDocumentTypeId is above zero as well.
-            If DefaultDocumentTypeId > 0 Then
+            ' This tests the default chosen above, so in daily-mail mode the daily-mail default
+            ' is applied when it is above zero.
+            If defaultDocumentTypIdToSet > 0 Then
                 DocumentTypeComboBox.SelectedValue = defaultDocumentTypIdToSet
             ElseIf DocumentTypes.Count > 0 Then
                 DocumentTypeComboBox.SelectedIndex = 0
