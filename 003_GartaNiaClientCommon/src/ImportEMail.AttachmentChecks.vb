@@ -53,8 +53,9 @@ Partial Public Class ImportEMail
                 End If
                 If Not attachmentList Is Nothing AndAlso attachmentList.Count > 0 Then
                     ' Grid row j is assumed to show attachmentList(j). If the counts differ, the
-                    ' mapping is unreliable and no checks run for this e-mail.
-                    If attachmentList.Count = AttachmentsDataGrid.RowCount Then
+                    ' mapping is unreliable and no grid checks run; e-mails not shown in the grid
+                    ' are still checked.
+                    If attachmentList.Count = AttachmentsDataGrid.RowCount OrElse (SaveMessageCheckBox.Checked AndAlso Not (Not CurrentEmail Is Nothing AndAlso CurrentEmail Is item)) Then
                         ' Only the attachments shown in the grid get per-cell errors. With
                         ' messages saved, these belong to CurrentEmail; otherwise they come from
                         ' the shared list.
@@ -521,7 +522,10 @@ Partial Public Class ImportEMail
     Private Sub SetMinSizeForAttachmentColumns()
         For Each col As System.Windows.Forms.DataGridViewColumn In AttachmentsDataGrid.Columns
             If Not col.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill AndAlso Not String.IsNullOrEmpty(col.HeaderText) Then
-                Dim minWidth As Drawing.Size = TextRenderer.MeasureText(AttachmentsDataGrid.CreateGraphics(), col.HeaderText, AttachmentsDataGrid.Font)
+                Dim minWidth As Drawing.Size
+                Using g As Drawing.Graphics = AttachmentsDataGrid.CreateGraphics()
+                    minWidth = TextRenderer.MeasureText(g, col.HeaderText, AttachmentsDataGrid.Font)
+                End Using
                 If col.Width < minWidth.Width Then
                     col.Width = minWidth.Width
                 End If
