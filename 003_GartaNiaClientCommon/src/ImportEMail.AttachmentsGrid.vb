@@ -163,6 +163,7 @@ Partial Public Class ImportEMail
       AutomaticalyChangeMatchedDocumentInfoInstance = itemSelectForm.AutomaticalyChangeMatchedDocumentInfoInstance
       selectedNode = itemSelectForm.SelectedNode
     End If
+    itemSelectForm.Dispose()
     Return selectedNode
   End Function
   ''' <summary>
@@ -181,6 +182,9 @@ Partial Public Class ImportEMail
         ' attachment type 7 present selects 7; 7 missing with default 3 selects 3; default 0
         ' selects the first entry.
         For iAttach As Integer = 0 To attachmentsDataSource.Count - 1
+          If iAttach < AttachmentsDataGrid.RowCount Then
+            DirectCast(AttachmentsDataGrid.Rows(iAttach).Cells(AttachDocTypeIdColumn.Index), DataGridViewComboBoxCell).Items.Clear()
+          End If
           For it As Integer = 0 To DocumentTypes.Count - 1
             Dim docType As DocumentType = DocumentTypes(it)
 
@@ -452,6 +456,7 @@ Partial Public Class ImportEMail
   ''' </summary>
   Protected Sub HideToolTip()
     LastRow = -1
+    _TooltipItem = Nothing
     If SuperToolTip IsNot Nothing Then
       If SuperToolTip.DefaultTooltipSettings IsNot Nothing Then
         SuperToolTip.DefaultTooltipSettings.BodyText = ""
@@ -464,8 +469,8 @@ Partial Public Class ImportEMail
     If row >= 0 AndAlso row < AttachmentsDataGrid.RowCount AndAlso AttachmentsDataGrid.RowCount > 0 Then
       Dim att As AttachmentDataSourceObject = GetAttachmentObjectFromGrid(row)
       If att IsNot Nothing Then
-        ' The tooltip is rebuilt only when the pointer moves to a different attachment, so it does
-        ' not flicker within the same one.
+        ' The tooltip is rebuilt only when the pointer moves to a different attachment or after it
+        ' was hidden, so it does not flicker within the same one.
         If _TooltipItem Is Nothing OrElse _TooltipItem IsNot att Then
           SuperToolTip.DefaultTooltipSettings = New SuperTooltipInfo()
           SuperToolTip.DefaultTooltipSettings.BodyText = att.ToolTip
@@ -499,7 +504,7 @@ Partial Public Class ImportEMail
 
       If itemDocumentTypeDocDefault IsNot Nothing Then
         Dim p = DocumentTypeComboBox.PointToClient(Cursor.Position)
-        Tooltip.Show(itemDocumentTypeDocDefault.Name, DocumentTypeComboBox, (p.X) + 10, (p.Y) + TooltipDuration, 2000)
+        Tooltip.Show(itemDocumentTypeDocDefault.Name, DocumentTypeComboBox, (p.X) + 10, (p.Y) + 20, 2000)
       End If
 
     End If
