@@ -269,8 +269,8 @@ Partial Public Class ImportEMail
                     Dim outlookDocumentAttachment = attachmentItem.OutlookDocumentAttachment
                     If outlookDocumentAttachment IsNot Nothing AndAlso CType(AttachmentsDataGrid.SelectedRows(0).Cells(SaveAttachmentColumn.Index).Value, Boolean) Then
                         ' The extension is matched with and without a leading dot, and
-                        ' case-sensitively, so "ZIP" is not matched.
-                        If outlookDocumentAttachment.Extension = "zip" OrElse outlookDocumentAttachment.Extension = ".zip" Then
+                        ' case-insensitively, so "ZIP" is matched too.
+                        If String.Equals(outlookDocumentAttachment.Extension, "zip", StringComparison.OrdinalIgnoreCase) OrElse String.Equals(outlookDocumentAttachment.Extension, ".zip", StringComparison.OrdinalIgnoreCase) Then
                             'alle check des Zips off setzen
                             For Each Attach As OutlookDocumentAttachmentClass In AllAttachmentList
                                 ' A zip and its extracted entries share the same GUID. Entries
