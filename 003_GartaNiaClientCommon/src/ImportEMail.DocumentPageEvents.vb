@@ -116,16 +116,21 @@ Partial Public Class ImportEMail
     End Sub
 
     ''' <summary>
-    ''' Parses the node's decoded text as an XML fragment, so that text must be well-formed once
-    ''' wrapped in a root element, or LoadXml throws. A node holding a simplegrid counts as empty
+    ''' Parses the node's decoded text as an XML fragment. Text that is not well-formed once
+    ''' wrapped in a root element is treated as plain content. A node holding a simplegrid counts as empty
     ''' when no row has a non-empty cell. Any other node counts as empty when its content is empty
     ''' or parses to integer zero, so "0" and "00" are empty and "5" is not.
     ''' </summary>
     Private Shared Function IsNodeEmpty(node As XmlElement) As Boolean
         Dim innerValue = 0
         Dim simpleGridDoc As New XmlDocument()
-        simpleGridDoc.LoadXml("<root>" & node.InnerText & "</root>")
-        If simpleGridDoc.SelectSingleNode("/root/simplegrid") IsNot Nothing Then
+        Dim isSimpleGrid As Boolean = False
+        Try
+            simpleGridDoc.LoadXml("<root>" & node.InnerText & "</root>")
+            isSimpleGrid = simpleGridDoc.SelectSingleNode("/root/simplegrid") IsNot Nothing
+        Catch ex As XmlException
+        End Try
+        If isSimpleGrid Then
             Return simpleGridDoc.SelectSingleNode("/root/simplegrid/row/cell[text()!='']") Is Nothing
         Else
             Return String.IsNullOrEmpty(node.InnerXml) OrElse (Int32.TryParse(node.InnerXml, innerValue) AndAlso innerValue = 0)
@@ -532,7 +537,7 @@ Partial Public Class ImportEMail
     ''' </summary>
     Friend Overloads Function OpenGartaniaObjectDocument(ByRef controlName As String, ByVal innerControl As GartaNiaObjectDocumentBase, ByRef controlLabel As String, Optional ByVal form As Form = Nothing) As System.Windows.Forms.DialogResult
         Try
-            Dim frm As New DocumentBaseHost()
+            Using frm As New DocumentBaseHost()
 
             If form Is Nothing Then form = Me
             If (innerControl IsNot Nothing) AndAlso TypeOf (innerControl) Is FileFormDesign Then
@@ -558,6 +563,7 @@ Partial Public Class ImportEMail
             frm.Text = controlLabel & ApplicationNames.GetFormTitleApplicationName()
             frm.InnerControl = innerControl
             Return frm.ShowDialog(form)
+            End Using
         Catch ex As Exception
             Fundamentals.Model.Log.LogException.LogFromOutlook(MyApplication.Provider, ex.ToString, True)
         End Try
