@@ -1128,7 +1128,7 @@ Public Class ImportOfficeDocument
     End Sub
 
     Private Function SaveDocument() As Boolean
-        Dim createDocumentType As Fundamentals.Enums.CreateDocumentType
+        Dim createDocumentType As Fundamentals.Enums.CreateDocumentType = Me.DocumentInfoControl.CreateDocumentType
         Dim success As Boolean = False
 
         ' On a repeat save the office file is not saved or copied again. This variable then
@@ -1216,13 +1216,13 @@ Public Class ImportOfficeDocument
                 tmpDocumentPathInHomeDir = Path.Combine(homeDirectoryReadOnly, filePartName)
                 ' Names over 204 characters are cut from the end of the name part. The GUID at
                 ' the start is kept, so uniqueness survives. Example: with ".docx" (5
-                ' characters) the name part is cut to 204 - 5 - 1 = 198 characters, and adding
-                ' the dot and extension gives 204.
+                ' characters) the name part is cut to 204 - 5 = 199 characters, and adding
+                ' the extension gives 204.
                 If filePartName.Length > 204 Then
                     Dim nameOfFile As String = Path.GetFileNameWithoutExtension(tmpDocumentPathInHomeDir)
                     Dim extensionPart As String = Path.GetExtension(tmpDocumentPathInHomeDir)
-                    nameOfFile = nameOfFile.Substring(0, 204 - extensionPart.Length - 1)
-                    tmpDocumentPathInHomeDir = Path.Combine(homeDirectoryReadOnly, (nameOfFile + "." + extensionPart))
+                    nameOfFile = nameOfFile.Substring(0, 204 - extensionPart.Length)
+                    tmpDocumentPathInHomeDir = Path.Combine(homeDirectoryReadOnly, (nameOfFile + extensionPart))
                 End If
 
                 Try
