@@ -140,8 +140,9 @@ Namespace ImportOutlookMessages
             Dim mailAdresses As String() = emailString.Split(";"c)
             For Each mail As String In mailAdresses
                 If Not String.IsNullOrEmpty(mail) Then
-                    If res.IndexOf(mail, res.IndexOf(mail) + 1) > -1 Then
-                        res = res.Remove(res.IndexOf(mail), (mail.Length + 1))
+                    Dim first As Integer = (";" & res & ";").IndexOf(";" & mail & ";")
+                    If first > -1 AndAlso (";" & res & ";").IndexOf(";" & mail & ";", first + 1) > -1 Then
+                        res = res.Remove(first, (mail.Length + 1))
                     End If
                 End If
             Next
