@@ -123,6 +123,7 @@ Namespace ImportOutlookMessages
             Get
                 ' This is a case-insensitive containment test of the extension within the text
                 ' returned for the label key.
+                If String.IsNullOrWhiteSpace(Me.Extension) Then Return False
                 Return GartaNia.Client.Label.GetLabel(SupportedImagesFormat).IndexOf(Me.Extension, StringComparison.OrdinalIgnoreCase) > -1
             End Get
         End Property
@@ -130,16 +131,24 @@ Namespace ImportOutlookMessages
 
         Public ReadOnly Property IsVideoAttachment() As Boolean
             Get
-                ' This uses the same containment test against the list passed through
-                ' Label.GetLabel, so ".MP4" is found in "*.mp4".
-                Return GartaNia.Client.Label.GetLabel("*.3g2;*.3gp;*.asf;*.asx;*.avi;*.flv;*.mov;*.mp4;*.mpg;*.rm;*.swf;*.vob;*.wmv;*.m4v").IndexOf(Me.Extension, StringComparison.OrdinalIgnoreCase) > -1
+                ' The list passed through Label.GetLabel is split on ";" and each entry is
+                ' compared case-insensitively, so ".MP4" matches "*.mp4".
+                Return IsExtensionInList(GartaNia.Client.Label.GetLabel("*.3g2;*.3gp;*.asf;*.asx;*.avi;*.flv;*.mov;*.mp4;*.mpg;*.rm;*.swf;*.vob;*.wmv;*.m4v"), Me.Extension)
             End Get
         End Property
         Public ReadOnly Property IsEmailAttachment() As Boolean
             Get
-                Return GartaNia.Client.Label.GetLabel("*.msg;*.eml").IndexOf(Me.Extension, StringComparison.OrdinalIgnoreCase) > -1
+                Return IsExtensionInList(GartaNia.Client.Label.GetLabel("*.msg;*.eml"), Me.Extension)
             End Get
         End Property
+
+        Private Shared Function IsExtensionInList(ByVal list As String, ByVal extension As String) As Boolean
+            If String.IsNullOrWhiteSpace(extension) Then Return False
+            For Each item As String In list.Split(";"c)
+                If String.Equals(item.Trim(), "*" & extension.Trim(), StringComparison.OrdinalIgnoreCase) Then Return True
+            Next
+            Return False
+        End Function
         Public Property IsEmbedded() As Boolean
             Get
                 Return _IsEmbedded
