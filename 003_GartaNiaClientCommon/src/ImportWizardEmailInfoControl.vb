@@ -40,6 +40,7 @@ Public Class ImportWizardEmailInfoControl
     Public Sub New()
         InitializeComponent()
         WarningLabel.Font = SegoeFont
+        UpdateControls()
     End Sub
 
 #End Region
