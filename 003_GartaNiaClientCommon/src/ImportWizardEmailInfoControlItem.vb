@@ -20,11 +20,11 @@ Public Class ImportWizardEmailInfoControlItem
         Set(ByVal value As ImportOutlookMessages.Mail)
             _Email = value
             ' EmailKey can still be Nothing when the mail's own key list is Nothing.
-            If EmailKey IsNot Nothing Then
+            If EmailKey IsNot Nothing AndAlso EmailKey.Count > 0 Then
                 Try
                     ' Key 0 is tried first. Key 1 is tried only when key 0 finds no record.
                     _EmailDestinationLog = Fundamentals.Model.Email.DestinationLog.LoadByEmailKey(MyApplication.Provider, EmailKey(0))
-                    If _EmailDestinationLog Is Nothing Then
+                    If _EmailDestinationLog Is Nothing AndAlso EmailKey.Count > 1 Then
                         _EmailDestinationLog = Fundamentals.Model.Email.DestinationLog.LoadByEmailKey(MyApplication.Provider, EmailKey(1))
                     End If
                 Catch ex As Exception
