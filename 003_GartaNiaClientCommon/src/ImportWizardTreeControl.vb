@@ -475,9 +475,9 @@ Public Class ImportWizardTreeControl
         End If
 
         If FileLocationTreeView.RemoveDummyNode(selectedTreeNode.Nodes) > 0 Then
-            ' The level is read by the new file's RefNodeId and NodeType, which were set from the
-            ' parent when the file was created.
-            Dim nodeCollection As Fundamentals.Model.GartaNiaObjectList(Of Gartania.Fundamentals.Model.Nodes.NodeBase) = Gartania.Fundamentals.Model.Nodes.NodeBase.LoadTreeLevel(MyApplication.Provider, file.RefNodeId, file.NodeType, SelectedNode.NodeType, Fundamentals.Enums.TreeType.ArchiveSelect, 0, 0, Fundamentals.Enums.NodeType.TreeNull, False, "", -2, 0, Fundamentals.Enums.NodeType.TreeNull, 0, False, False, False, False, False, False, False, "")
+            ' The level is read by the new file's RefNodeId, which was set from the parent when
+            ' the file was created, and by the parent tree node's own NodeType.
+            Dim nodeCollection As Fundamentals.Model.GartaNiaObjectList(Of Gartania.Fundamentals.Model.Nodes.NodeBase) = Gartania.Fundamentals.Model.Nodes.NodeBase.LoadTreeLevel(MyApplication.Provider, file.RefNodeId, CType(selectedTreeNode.Tag, Fundamentals.Model.Nodes.NodeBase).NodeType, SelectedNode.NodeType, Fundamentals.Enums.TreeType.ArchiveSelect, 0, 0, Fundamentals.Enums.NodeType.TreeNull, False, "", -2, 0, Fundamentals.Enums.NodeType.TreeNull, 0, False, False, False, False, False, False, False, "")
             FileLocationTreeView.RemoveDummyNode(selectedTreeNode.Nodes)
             For Each node As Fundamentals.Model.Nodes.NodeBase In nodeCollection
                 node.NodeKind = SelectedNode.NodeKind
@@ -777,7 +777,7 @@ Public Class ImportWizardTreeControl
         ' sender is Nothing only for direct calls. The verify list is then left unchanged, and
         ' only CheckedNodes and the selections list are updated.
         If sender IsNot Nothing Then
-            selectedNode = CType(sender, UI.GartaniaTreeView.FileLocationTreeView).SelectedNode
+            selectedNode = e.Cell.Parent
             If FileLocationTreeView.AllowMultySelectByCTRLClick Then
                 ' In CTRL mode, a check made without CTRL first clears every other check, so only
                 ' one location stays chosen.
@@ -817,9 +817,20 @@ Public Class ImportWizardTreeControl
                    nodeModel.NodeType <> Fundamentals.Enums.NodeType.WorktimeCategoryRoot Then
 
                     ' The same item can appear at several places in the tree, so entries are
-                    ' de-duplicated by Id and NodeType rather than by object. If a match is
-                    ' already listed, that earlier object stays in the list and nodeModel is not
-                    ' added.
+                    ' de-duplicated by Id and NodeType rather than by object. An entry for another
+                    ' copy of the item is replaced by nodeModel, together with its row in the
+                    ' selections list.
+                    For i As Integer = CheckedNodes.Count - 1 To 0 Step -1
+                        Dim oldModel As Fundamentals.Model.Nodes.NodeBase = CheckedNodes(i)
+                        If oldModel IsNot nodeModel AndAlso oldModel.Id = nodeId AndAlso oldModel.NodeType = nodeType Then
+                            For j As Integer = SelectionsTree.Nodes.Count - 1 To 0 Step -1
+                                If SelectionsTree.Nodes(j).Tag Is oldModel Then
+                                    SelectionsTree.Nodes.Remove(SelectionsTree.Nodes(j))
+                                End If
+                            Next
+                            CheckedNodes.RemoveAt(i)
+                        End If
+                    Next
                     Dim list As Integer = CheckedNodes.Where(Function(o) o.Id = nodeId AndAlso o.NodeType = nodeType).Count()
 
                     If list = 0 Then
@@ -1250,7 +1261,7 @@ Public Class ImportWizardTreeControl
         If SelectionsTree.Nodes.Count <> 0 Then
             Dim node As DevComponents.AdvTree.Node = SelectionsTree.Nodes(0)
             If SelectionsTree.Nodes.Count = 1 Then
-                node.Cells(0).Images.Image = Images.GetBitmap(Fundamentals.Enums.Images.Shortcut_16x16, Fundamentals.Enums.ImageResolution.Normal)
+                node.Cells(0).Images.Image = My.Resources.Square_16x16
             Else
                 Dim isShortcutState As Boolean = False
                 Dim nodeModel As Fundamentals.Model.Nodes.NodeBase = TryCast(node.Tag, Fundamentals.Model.Nodes.NodeBase)
