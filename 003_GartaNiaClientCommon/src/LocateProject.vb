@@ -30,7 +30,7 @@ Public Class LocateProject
         OK_Button.Enabled = False
         ' The loop walks backwards because matching nodes are removed during it. Virtual nodes of
         ' type NOT_STARTED or COMPLETED directly under the first root are dropped from the list.
-        For i As Integer = ProjectTreeView.Nodes(0).Nodes.Count - 1 To 0 Step -1
+        For i As Integer = If(ProjectTreeView.Nodes.Count > 0, ProjectTreeView.Nodes(0).Nodes.Count, 0) - 1 To 0 Step -1
             Dim node As DevComponents.AdvTree.Node
             node = ProjectTreeView.Nodes(0).Nodes.Item(i)
             If TypeOf node.Tag Is GartaNia.Fundamentals.Model.Nodes.VirtualNode Then
