@@ -8,7 +8,8 @@ Public Class MenuControl
 
     Private Sub ButtonX3_Click(sender As Object, e As EventArgs) Handles ButtonX3.Click
 
-        ' Each click adds four new items, so the list grows by four every time.
+        ' The four items are added on the first click only.
+        If ButtonX3.SubItems.Count > 0 Then Exit Sub
         ButtonItem1 = New ButtonItem()
         ButtonItem2 = New ButtonItem()
         ButtonItem3 = New ButtonItem()
@@ -51,8 +52,8 @@ Public Class MenuControl
 
     Private Sub ButtonX2_Click(sender As Object, e As EventArgs) Handles ButtonX2.Click
 
-        ' Assigning this WithEvents field moves the ButtonX3.Click handling to the new button; a
-        ' button added by an earlier click stays in the panel without that handler.
+        ' The button is created once; later clicks keep the existing button and its handler.
+        If ButtonX3 IsNot Nothing Then Exit Sub
         ButtonX3 = New ButtonX()
 
         ' ButtonX3
