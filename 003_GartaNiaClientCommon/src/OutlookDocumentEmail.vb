@@ -408,6 +408,7 @@ Public Class OutlookDocumentEmail
 
 
     Private Function SaveAttachmentAsSeparateDocument(ByVal document As Fundamentals.Model.Document, ByVal attachment As OutlookDocumentAttachmentClass, ByVal resizeImage As Boolean, ByRef documentId As Integer, ByVal resultAskAboutCopyParts As Fundamentals.Model.Part.Part.CopyPartsFromDocumentToParentFile, ByVal location As Fundamentals.Model.Nodes.NodeBase, DirectoryPath As String) As String
+        documentId = 0
         ' If the file is missing, for example after a failed save in GetAttachmentList, it is
         ' saved again under a GUID name. The extension is joined after a dot, so "pdf" gives
         ' "<guid>.pdf".
@@ -464,8 +465,7 @@ Public Class OutlookDocumentEmail
             document.CustomData = "<customdata><row/></customdata>" 'custom data must always be filled
         End If
         Try
-            ' documentId changes only when a document comes back. On failure it keeps its previous
-            ' value.
+            ' documentId changes only when a document comes back. On failure it stays 0.
             Dim d As Fundamentals.Model.Document = SaveDocument(Email, document, attachment.Attachment.FileLocation, resizeImage, saveDocumentError, resultAskAboutCopyParts)
 
             If Not String.IsNullOrEmpty(saveDocumentError) Then
@@ -499,6 +499,7 @@ Public Class OutlookDocumentEmail
     ''' and that clone is what gets saved and checked in.
     ''' </summary>
     Private Function SaveAttachmentAsNewDocumentVersion(ByVal document As Fundamentals.Model.Document, ByVal attachment As OutlookDocumentAttachmentClass, ByVal resizeImage As Boolean, ByRef documentId As Integer, DirectoryPath As String) As String
+        documentId = 0
         If String.IsNullOrEmpty(attachment.Attachment.FileLocation) OrElse Not Functions.File.FileExists(attachment.Attachment.FileLocation) Then
             attachment.Attachment.FileLocation = IO.Path.Combine(DirectoryPath, Guid.NewGuid.ToString() & "." & attachment.Attachment.Extension)
             Try
@@ -558,6 +559,7 @@ Public Class OutlookDocumentEmail
                 Dim action As Fundamentals.Enums.ActionType = Fundamentals.Enums.ActionType.NewMajorVersion
                 .Save(False, False, False, False, False, False, needVersioning, False, False, False, Fundamentals.Model.Part.Part.CopyPartsFromDocumentToParentFile.NoCopy, False, Integer.MinValue, Fundamentals.Enums.CallerSource.UserInterface)
                 .CheckIn("", action, False, newVersionContent, Fundamentals.Enums.DocumentVersionLogAction.NewVersion, Globalization.CultureInfo.CurrentCulture.Name, True, True, resizeImage, False)
+                documentId = .Id
                 If action = Fundamentals.Enums.ActionType.NewMajorVersion OrElse action = Fundamentals.Enums.ActionType.NewMinorVersion Then
                     Try
                         ' Republish errors are ignored, so the checked-in version stands even if
@@ -730,6 +732,9 @@ Public Class OutlookDocumentEmail
 
                     errorMessage = Me.SaveDocumentShortcut(documentMessage, selectedNode)
                     If Not String.IsNullOrEmpty(errorMessage) Then
+                        Dim saveShortcutResult As New ImportResultItem(Me, selectedNode)
+                        saveShortcutResult.SetErrorMessage(errorMessage)
+                        importEmailResult.Add(saveShortcutResult)
                         Return ImportResult.Failure
                     End If
                 End If
@@ -1281,6 +1286,7 @@ Public Class OutlookDocumentEmail
     ''' resizing is always off for this check-in.
     ''' </summary>
     Private Function SaveComposedPdfDocumentAsNewDocumentVersion(ByVal pdfItem As ComposePdfOutputItem, ByRef documentId As Integer) As String
+        documentId = 0
 
         Dim errorMessage As String = String.Empty
         Dim parentDocument As Fundamentals.Model.Document = Nothing
@@ -1314,6 +1320,7 @@ Public Class OutlookDocumentEmail
             Dim action As Fundamentals.Enums.ActionType = Fundamentals.Enums.ActionType.NewMajorVersion
             parentDocument.Save(False, False, False, False, False, False, needVersioning, False, False, False, Fundamentals.Model.Part.Part.CopyPartsFromDocumentToParentFile.NoCopy, False, Integer.MinValue, Fundamentals.Enums.CallerSource.UserInterface)
             parentDocument.CheckIn("", action, False, newVersionContent, Fundamentals.Enums.DocumentVersionLogAction.NewVersion, Globalization.CultureInfo.CurrentCulture.Name, True, True, False, False)
+            documentId = parentDocument.Id
 
             If action = Fundamentals.Enums.ActionType.NewMajorVersion OrElse action = Fundamentals.Enums.ActionType.NewMinorVersion Then
                 Try
@@ -1691,12 +1698,12 @@ Public Class OutlookDocumentEmail
                     Return ex.ToString()
                 End Try
 
-                If document.Id = -2 Then
-                    Return Label.GetLabel("@General_NeitherDocumentVersionCanBeCreated")
-                End If
-
                 If document Is Nothing Then
                     Return Label.GetLabel("@Outlook_UnableSaveAttachmentAsDocument")
+                End If
+
+                If document.Id = -2 Then
+                    Return Label.GetLabel("@General_NeitherDocumentVersionCanBeCreated")
                 End If
             Else
                 Return Label.GetLabel("@Outlook_FileCannotBeMoved")
