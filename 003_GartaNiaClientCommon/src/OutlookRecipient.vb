@@ -46,8 +46,8 @@ Public Class OutlookRecipient
 
     Sub New(name As String, recipientAddress As String, address As String, type As Int32)
         Me.Name = name
-        Me.Address = address
-        ' ParsedAddress starts equal to Address and can be set separately later.
+        Me.Address = recipientAddress
+        ' ParsedAddress starts from the address argument and can be set separately later.
         Me.ParsedAddress = address
         Me.Type = type
     End Sub
