@@ -946,11 +946,11 @@ Partial Class SelectParentNodeForAttachment
     End Sub
 
     Private Sub OUTree_PathChanged() Handles AdvTree1.PathChanged
-        ExplorerTreeViewPathSelector.Visible = True
+        If ExplorerTreeViewPathSelector IsNot Nothing Then ExplorerTreeViewPathSelector.Visible = True
         If Not Me.AdvTree1.SelectedNode Is Nothing Then
             Me.AdvTree1.SelectedNode.EnsureVisible()
         End If
-        ExplorerTreeViewPathSelector.Refresh()
+        If ExplorerTreeViewPathSelector IsNot Nothing Then ExplorerTreeViewPathSelector.Refresh()
     End Sub
 
     Private Sub SelectGartaNiaItem_Shown(sender As Object, e As EventArgs)
