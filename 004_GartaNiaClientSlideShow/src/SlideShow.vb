@@ -79,11 +79,14 @@ Public Class SlideShow
             SlideShowTimer.Stop()
 
             ShowNormalSize()
+            PanelEx1.Visible = True
+            RefreshNavigationPanel()
         Else
             UseEffects = True
             AddHandler AnimationControl.AnimationDone, AddressOf AnimationControl_AnimationDone
 
             ShowFullScreen()
+            PanelEx1.Visible = False
 
             ' TimeInterval is in seconds and must be set above zero before playing, because
             ' Timer.Interval rejects zero. For example, 5 gives 5000 ms.
@@ -185,12 +188,14 @@ Public Class SlideShow
     Private LastSize As System.Drawing.Size = New System.Drawing.Size
     Private LastFormWindowState As FormWindowState
     Private LastLocation As System.Drawing.Point
+    Private LastFormBorderStyle As Windows.Forms.FormBorderStyle
 
     Public Sub ShowFullScreen()
         ' The current state is saved before anything changes, so ShowNormalSize can restore it.
         LastFormWindowState = Me.WindowState
         LastSize = Me.Size
         LastLocation = Me.Location
+        LastFormBorderStyle = Me.FormBorderStyle
 
         Me.BackColor = System.Drawing.Color.Black
         Me.TopMost = True
@@ -209,7 +214,7 @@ Public Class SlideShow
 
     Private Sub ShowNormalSize()
         Me.TopMost = False
-        Me.FormBorderStyle = Windows.Forms.FormBorderStyle.Sizable
+        Me.FormBorderStyle = LastFormBorderStyle
         Me.WindowState = LastFormWindowState
 
         Me.Size = LastSize
