@@ -3413,7 +3413,7 @@ Public Enum Job
     WebFile_LoadById = 10302001
     WebFile_Save = 10302002
     WebFile_Delete = 10302003
-    WebFile_LoadAll = 10301004
+    WebFile_LoadAll = 10302004
     WebFile_LoadByParent = 10302005
     WebFile_LoadByPath = 10302007
     WebFile_LoadByGuid = 10302008
