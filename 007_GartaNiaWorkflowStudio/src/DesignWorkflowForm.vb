@@ -443,6 +443,7 @@ Public Class DesignWorkflowForm
             For Each p As Model.Workflow.WorkflowVersionProperty In Me.DeletedWFVersionProperties
                 p.Delete()
             Next
+            Me._DeletedWFVersionProperties = Nothing
         End If
         If Not WorkflowVersion.WorkflowVersionMethods Is Nothing Then
             For Each p As Model.Workflow.WorkflowVersionMethod In WorkflowVersion.WorkflowVersionMethods
