@@ -53,6 +53,7 @@ Public Class EventManagerAreaManager
   End Sub
 
   Private Sub Component_SelectionChanged()
+    If SystemEvents Is Nothing OrElse Workflows Is Nothing OrElse ObjectTypes Is Nothing OrElse WorkflowSystemEvents Is Nothing Then Return
     SetConditionGroupboxLabel()
     ' List views are filled before the checkbox states, which depend on their selections. The
     ' fresh argument object is only used to carry a cancel flag.
@@ -339,7 +340,7 @@ Public Class EventManagerAreaManager
         End If
       Next
     Catch
-      Return
+      Throw
     Finally
       EventWorkflowReferences.UseWaitCursor = False
     End Try
