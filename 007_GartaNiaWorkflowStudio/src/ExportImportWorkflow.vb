@@ -245,10 +245,14 @@ Public Class ImportWorkflow
         ' The bytes are round-tripped through a temp file to read them as text. Replace swaps
         ' every occurrence of the old class name, not only the class declaration.
         Dim tmpfile As String = My.Computer.FileSystem.GetTempFileName()
-        My.Computer.FileSystem.WriteAllBytes(tmpfile, _CurrentWorkflowVersion.XomlFile.ToArray(), False)
-        Dim xomlText As String = My.Computer.FileSystem.ReadAllText(tmpfile)
-        My.Computer.FileSystem.WriteAllText(tmpfile, xomlText.Replace(_CurrentOldClassName, _CurrentWorkflowVersion.ClassName), False)
-        _CurrentWorkflowVersion.XomlFile = My.Computer.FileSystem.ReadAllBytes(tmpfile)
+        Try
+            My.Computer.FileSystem.WriteAllBytes(tmpfile, _CurrentWorkflowVersion.XomlFile.ToArray(), False)
+            Dim xomlText As String = My.Computer.FileSystem.ReadAllText(tmpfile)
+            My.Computer.FileSystem.WriteAllText(tmpfile, xomlText.Replace(_CurrentOldClassName, _CurrentWorkflowVersion.ClassName), False)
+            _CurrentWorkflowVersion.XomlFile = My.Computer.FileSystem.ReadAllBytes(tmpfile)
+        Finally
+            IO.File.Delete(tmpfile)
+        End Try
         _CurrentWorkflowVersion.Save()
 
     End Sub
