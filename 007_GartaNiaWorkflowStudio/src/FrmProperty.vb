@@ -96,9 +96,9 @@ Public Class FrmProperty
             isValid = False
             ErrorProvider.SetError(Me.PropertyNameTextBox, Label.GetLabel("@General_EnteredNameTooLong", My.MyApplication.Provider))
         Else
-            ' The pattern is not anchored and needs at least two characters, so a one-character
-            ' name never matches.
-            Dim r As Regex = New Regex("(\p{L}|_){1,255}(\p{L}|\d|_){1,255}")
+            ' The pattern is not anchored and needs a letter or digit after any leading '_', so a
+            ' name made only of '_' never matches.
+            Dim r As Regex = New Regex("(?=_*(\p{L}|\d))(\p{L}|_)(\p{L}|\d|_){0,254}")
             Dim isSpecialRegexCheckOk As Boolean = False
             Dim matches As MatchCollection = r.Matches(PropertyName)
             If Not matches Is Nothing AndAlso matches.Count <> 0 Then
