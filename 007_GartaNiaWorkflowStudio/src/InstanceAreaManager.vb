@@ -108,7 +108,7 @@ Public Class InstanceAreaManager
       ' The grid row may be stale, so the state is reloaded before aborting. If it changed
       ' meanwhile, the user is told and nothing is aborted.
       Dim wi As WorkflowInstance = WorkflowInstance.LoadById(My.MyApplication.Provider, instance.WorkflowInstanceId)
-      If wi.State = WorkflowInstanceState.NotStarted Then
+      If wi IsNot Nothing AndAlso wi.State = WorkflowInstanceState.NotStarted Then
         wi.AbortNotStarted("@General_AbortedManually")
       Else
         Client.Common.MyApplication.MsgBox(Fundamentals.Label.GetLabel("@Workflow_InstanceStateChanged", InstanceDataGridViewX.SelectedItem.WorkflowInstanceNode.WorkflowInstance, InstanceDataGridViewX.SelectedItem.DisplayText), MsgBoxStyle.OkOnly, Fundamentals.Label.GetLabel("@General_ConfirmWorkflowAbort"), ParentForm, "")
