@@ -204,7 +204,7 @@ Partial Class InstanceDataGridViewX
         '
         'InstanceGridIncrementalSearch
         '
-        Me.InstanceGridIncrementalSearch.ColumnName = "NameColumn"
+        Me.InstanceGridIncrementalSearch.ColumnName = "NameDataGridViewTextBoxColumn"
         Me.InstanceGridIncrementalSearch.Grid = Me.CustomDataGridViewX
         '
         'TableLayoutPanel1
