@@ -160,7 +160,7 @@ Public Class InstanceFilterControl
     End Sub
 
     Private Sub StateComboBoxEx_SelectedIndexChanged(sender As Object, e As EventArgs) Handles StateComboBoxEx.SelectedIndexChanged
-        ' Completed has no case here, so both date filters keep whatever enabled state and values
+        ' A state with no case here leaves both date filters with whatever enabled state and values
         ' they already had.
         Select Case Me.CurrentState
             Case WorkflowInstanceState.Initial
@@ -169,12 +169,12 @@ Public Class InstanceFilterControl
                 Me.CompletedDateFilterControl.Enabled = False
                 Me.CompletedDateFilterControl.Clear()
 
-            Case WorkflowInstanceState.NotRunning, WorkflowInstanceState.Suspended
+            Case WorkflowInstanceState.NotRunning, WorkflowInstanceState.Suspended, WorkflowInstanceState.Running
                 Me.StartedDateFilterControl.Enabled = True
                 Me.CompletedDateFilterControl.Enabled = False
                 Me.CompletedDateFilterControl.Clear()
 
-            Case WorkflowInstanceState.Running, WorkflowInstanceState.All
+            Case WorkflowInstanceState.Completed, WorkflowInstanceState.All
                 Me.StartedDateFilterControl.Enabled = True
                 Me.CompletedDateFilterControl.Enabled = True
         End Select
