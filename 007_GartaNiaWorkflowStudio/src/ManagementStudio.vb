@@ -552,8 +552,9 @@ Public Class ManagementStudio
     End Sub
 
     Private Sub AboutButtonItem_Click(sender As Object, e As EventArgs) Handles AboutButtonItem.Click
-        Dim newAboutBox As New GartaNia.Client.AboutBox
-        newAboutBox.ShowDialog()
+        Using newAboutBox As New GartaNia.Client.AboutBox
+            newAboutBox.ShowDialog()
+        End Using
     End Sub
 
 
