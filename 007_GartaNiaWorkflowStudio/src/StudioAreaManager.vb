@@ -259,11 +259,11 @@ Public Class StudioAreaManager
 
         'Add Custom Fields
         For Each dr As Model.MetaForms.Field In dv
-            ' Custom fields are added a second time, with the related-table prefix. For
-            ' example, a checkbox named Approved on the document table yields Approved and
-            ' file_Approved, both Boolean. Dropdown and list fields are skipped in this pass,
-            ' though the first pass maps them to String.
-            If Not String.IsNullOrEmpty(dr.Name) AndAlso Char.IsLetter(dr.Name.Chars(0)) Then
+            ' Custom fields are added a second time, with the related-table prefix, when the
+            ' table has one. For example, a checkbox named Approved on the document table yields
+            ' Approved and file_Approved, both Boolean. Dropdown and list fields are skipped in
+            ' this pass, though the first pass maps them to String.
+            If prefix <> "" AndAlso Not String.IsNullOrEmpty(dr.Name) AndAlso Char.IsLetter(dr.Name.Chars(0)) Then
                 Select Case dr.Type
                     Case Enums.Designer.BaseFieldType.SINGLELINETEXT,
                          Enums.Designer.BaseFieldType.PASSWORD,
@@ -415,7 +415,7 @@ Public Class StudioAreaManager
         ' Only the last imported workflow is added to the grid and selected.
         If import.LastImportedWorkflow IsNot Nothing Then
 
-            If Me.GartaNiaObjectItemPanel.TableId = Me.GartaNiaObjectItemPanel.TableId Then
+            If Me.GartaNiaObjectItemPanel.TableId = import.LastImportedWorkflow.TableId Then
                 import.LastImportedWorkflow.Reload()
                 AddWorkflow(import.LastImportedWorkflow, True)
             End If
