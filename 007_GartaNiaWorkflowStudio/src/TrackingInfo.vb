@@ -168,6 +168,7 @@ Public Class TrackingInfo
         SharedControls.DisplayEventItemList.GetInstance.ReloadTrackingInformation(New Guid(_InstanceSearchResultItem.WorkflowInstanceNode.WorkflowInstance), Me.EventList)
         Me.ActivitiesDataGridViewX.Enabled = True
         Me.ActivitiesBindingSource.ResetBindings(False)
+        Me.EventsLabel.Text = Label.GetLabel("@General_XEvents", Me.EventList.Count.ToString)
     End Sub
 
 #End Region
