@@ -101,8 +101,8 @@ Public Class LocateServer
     Private Sub HideDetails()
         DetailsButton.Text = DetailsButton.Text.Replace("<<", ">>")
         ExceptionGroupBox.Visible = False
+        Me.Height = Me.Height - ExceptionGroupBox.Height
         ExceptionGroupBox.Height = 0
-        Me.Height = Me.Height + ExceptionGroupBox.Height
     End Sub
 
 
