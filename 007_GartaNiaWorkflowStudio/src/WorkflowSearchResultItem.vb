@@ -202,7 +202,9 @@ Public Class WorkflowSearchResultItem
 #Region "Static Paint Members"
 
     Public Shared Sub PaintCell(dataGridView As DataGridViewX, e As DataGridViewCellPaintingEventArgs, fcolor As Color, bcolor As Color, text As String)
-        e.Graphics.FillRectangle(New SolidBrush(bcolor), e.CellBounds)
+        Using backBrush As New SolidBrush(bcolor)
+            e.Graphics.FillRectangle(backBrush, e.CellBounds)
+        End Using
 
         ' The text box is three title-heights tall, so wrapped text can take about three lines.
         Dim factor As Integer = 3
@@ -238,7 +240,9 @@ Public Class WorkflowSearchResultItem
     ''' <param name="bitmap"></param>
     ''' <remarks></remarks>
     Public Shared Sub PaintCell(dataGridView As DataGridViewX, e As DataGridViewCellPaintingEventArgs, fcolor As Color, bcolor As Color, title As String, details As String, Optional bitmap As Bitmap = Nothing)
-        e.Graphics.FillRectangle(New SolidBrush(bcolor), e.CellBounds)
+        Using backBrush As New SolidBrush(bcolor)
+            e.Graphics.FillRectangle(backBrush, e.CellBounds)
+        End Using
 
         ' The detail box is two title-heights tall.
         Dim factor As Integer = 2
@@ -287,7 +291,9 @@ Public Class WorkflowSearchResultItem
     ''' This matches the PaintCell above except that the details are drawn without TrimPrompt.
     ''' </summary>
     Public Shared Sub PaintCell1(dataGridView As DataGridViewX, e As DataGridViewCellPaintingEventArgs, fcolor As Color, bcolor As Color, title As String, details As String, Optional bitmap As Bitmap = Nothing)
-        e.Graphics.FillRectangle(New SolidBrush(bcolor), e.CellBounds)
+        Using backBrush As New SolidBrush(bcolor)
+            e.Graphics.FillRectangle(backBrush, e.CellBounds)
+        End Using
 
         Dim factor As Integer = 2
         Dim x, y, width, height As Integer
@@ -337,7 +343,9 @@ Public Class WorkflowSearchResultItem
     ''' <param name="details2"></param>
     ''' <remarks></remarks>
     Public Shared Sub PaintCell(dataGridView As DataGridViewX, e As DataGridViewCellPaintingEventArgs, fcolor As Color, bcolor As Color, title As String, details1 As String, details2 As String)
-        e.Graphics.FillRectangle(New SolidBrush(bcolor), e.CellBounds)
+        Using backBrush As New SolidBrush(bcolor)
+            e.Graphics.FillRectangle(backBrush, e.CellBounds)
+        End Using
 
         Dim x, y, width, height As Integer
         ' Every line box uses the title's measured height. Detail 1 sits at y+h-1 and Detail 2 at
@@ -393,8 +401,12 @@ Public Class WorkflowSearchResultItem
             Return Me.ImageDict(tableId)
         Else
             ' A 12x12 overlay on the 24x24 table icon covers its bottom-right quarter.
-            Dim editedImage As Image = GartaNia.ImageHelperFunctions.Image.ResizeImage(My.Resources.Edited, New Size(12, 12))
-            Dim wfImage As Bitmap = CType(Fundamentals.Model.Icon.Icon.CombineTwoImages(CommonMethods.EnumToImage24x24(tableId), editedImage, False, Fundamentals.Model.Icon.Icon.CornersOfImage.BottomRight), Bitmap)
+            Dim wfImage As Bitmap
+            Using editedResource As Image = My.Resources.Edited
+                Using editedImage As Image = GartaNia.ImageHelperFunctions.Image.ResizeImage(editedResource, New Size(12, 12))
+                    wfImage = CType(Fundamentals.Model.Icon.Icon.CombineTwoImages(CommonMethods.EnumToImage24x24(tableId), editedImage, False, Fundamentals.Model.Icon.Icon.CornersOfImage.BottomRight), Bitmap)
+                End Using
+            End Using
             ' Add is reached only when the key is absent, so it cannot throw on a duplicate key
             ' within a single thread.
             Me.ImageDict.Add(tableId, wfImage)
