@@ -120,6 +120,7 @@ Public Class BasicSettingsControl
         Else
             Form.ShowDialog()
         End If
+        Form.Dispose()
     End Sub
 
     Private Sub UserPictureBox_MouseHover(sender As Object, e As EventArgs) Handles UserPictureBox.MouseHover
