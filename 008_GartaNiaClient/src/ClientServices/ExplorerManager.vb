@@ -445,15 +445,15 @@ Namespace ClientServices
         End Sub
 
         Public Function Document_CheckOut(ByVal OUItem As Client.UserInterface.OU.OUItem, ByVal tree As Client.UI.GartaniaTreeView.GartaniaTreeView, ByVal explorer As Client.UserInterface.BaseClasses.ExplorerBase) As System.Windows.Forms.DialogResult Implements IExplorerManager.Document_CheckOut
-            My.Application.GartaNiaExplorer.Document_CheckOut(OUItem, tree, explorer, False)
+            Return My.Application.GartaNiaExplorer.Document_CheckOut(OUItem, tree, explorer, False)
         End Function
 
         Public Function Document_ShowSpecVersion(ByVal OUItem As Client.UserInterface.OU.OUItem, ByVal showDocumentTypeVersion As Fundamentals.Model.DocumentVersion.ShowDocumentTypeVersion, ByVal explorer As Client.UserInterface.BaseClasses.ExplorerBase) As System.Windows.Forms.DialogResult Implements IExplorerManager.Document_ShowSpecVersion
-            My.Application.GartaNiaExplorer.Document_ShowSpecVersion(OUItem, showDocumentTypeVersion, explorer)
+            Return My.Application.GartaNiaExplorer.Document_ShowSpecVersion(OUItem, showDocumentTypeVersion, explorer)
         End Function
 
         Public Function Document_ShowActiveVersion(ByVal OUItem As Client.UserInterface.OU.OUItem) As System.Windows.Forms.DialogResult Implements ClientInterfaces.IExplorerManager.Document_ShowActiveVersion
-            My.Application.GartaNiaExplorer.Document_ShowActiveVersion(OUItem)
+            Return My.Application.GartaNiaExplorer.Document_ShowActiveVersion(OUItem)
         End Function
 
         Public Function OpenPropertiesAllowed() As Boolean Implements IExplorerManager.OpenPropertiesAllowed
@@ -1415,7 +1415,7 @@ Namespace ClientServices
             Next
             ' CurrentPage is 1-based and SelectedIndex is 0-based, so CurrentPage 3 selects index
             ' 2. With no pages or a CurrentPage of zero, nothing is selected.
-            If (My.Application.GartaNiaExplorer.PageComboBox.Items.Count > 0 AndAlso search.CurrentPage > 0) And My.Application.GartaNiaExplorer.PageComboBox.Items.Count >= search.CurrentPage - 1 Then
+            If (My.Application.GartaNiaExplorer.PageComboBox.Items.Count > 0 AndAlso search.CurrentPage > 0) And My.Application.GartaNiaExplorer.PageComboBox.Items.Count >= search.CurrentPage Then
                 My.Application.GartaNiaExplorer.PageComboBox.SelectedIndex = search.CurrentPage - 1
             End If
             My.Application.GartaNiaExplorer.AreEventsAllowed = True
