@@ -39,10 +39,11 @@ Namespace ClientServices
             If userResult <> MsgBoxResult.Yes Then
                 Return False
             ElseIf instOpened = 1 AndAlso editingDocCount > 0 Then
-                Dim dlg As Form = New UserInterface.Forms.OpenedDocuments
-                If dlg.ShowDialog() = DialogResult.Cancel Then
-                    Return False
-                End If
+                Using dlg As Form = New UserInterface.Forms.OpenedDocuments
+                    If dlg.ShowDialog() = DialogResult.Cancel Then
+                        Return False
+                    End If
+                End Using
             End If
 
             Return True
