@@ -54,6 +54,9 @@ Public Class DownloadUpdateArchiveForm
             End If
         Catch ex As Exception
         End Try
+
+        StopUpdatingUI()
+        RemoveHandler Microsoft.Win32.SystemEvents.TimerElapsed, AddressOf Downloading_UpdateRelatedData
     End Sub
 
     Private Sub DownloadUpdateArchiveForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -68,6 +71,17 @@ Public Class DownloadUpdateArchiveForm
     End Sub
 
     Private Sub Downloading_DownloadFileCompleted(sender As Object, e As AsyncCompletedEventArgs)
+        If e.Cancelled Then
+            Exit Sub
+        End If
+
+        If e.Error IsNot Nothing Then
+            MsgBox(Label.GetLabel("@General_UnableDownloadUpdate"), MsgBoxStyle.Information, Label.GetLabel("@General_gartania"))
+            Me.DialogResult = Windows.Forms.DialogResult.Cancel
+            Close()
+            Exit Sub
+        End If
+
         DownloadFinished = True
         ButtonCancel.Enabled = False
         ProgressLabel.Text = "100%"
