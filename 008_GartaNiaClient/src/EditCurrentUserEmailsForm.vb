@@ -78,7 +78,7 @@ Public Class EditCurrentUserEmailsForm
             Case DialogResult.Yes
                 'Save
                 SaveButtonItem_Click(Nothing, Nothing)
-                Return True
+                Return Not ValueIsChanged
             Case DialogResult.No
                 Return True
         End Select
