@@ -78,9 +78,9 @@ Public Class EditCurrentUserHDForm
             Case System.Windows.Forms.DialogResult.Cancel
                 Return False
             Case System.Windows.Forms.DialogResult.Yes
-                ' Yes runs the save handler, and the close goes ahead either way.
+                ' Yes runs the save handler, and the close goes ahead only if the save succeeded.
                 SaveButtonItem_Click(Nothing, Nothing)
-                Return True
+                Return Not Me.ValueIsChanged
             Case System.Windows.Forms.DialogResult.No
                 Return True
         End Select
@@ -144,12 +144,13 @@ Public Class EditCurrentUserHDForm
     End Sub
 
     Private Sub BrowseButton_Click(sender As Object, e As EventArgs) Handles BrowseButton.Click
-        Dim browseDlg As New System.Windows.Forms.FolderBrowserDialog
-        Dim OkPressed As DialogResult
-        OkPressed = browseDlg.ShowDialog(Me)
-        If OkPressed = Windows.Forms.DialogResult.OK Then
-            Me.NewHDTextBox.Text = browseDlg.SelectedPath
-        End If
+        Using browseDlg As New System.Windows.Forms.FolderBrowserDialog
+            Dim OkPressed As DialogResult
+            OkPressed = browseDlg.ShowDialog(Me)
+            If OkPressed = Windows.Forms.DialogResult.OK Then
+                Me.NewHDTextBox.Text = browseDlg.SelectedPath
+            End If
+        End Using
     End Sub
 
 #End Region
