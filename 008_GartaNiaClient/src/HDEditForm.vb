@@ -82,7 +82,7 @@ Public Class HDEditForm
     Private Sub HDGlobalSettingForm_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
 
         'Process key events
-        If e.Control And e.KeyCode = Keys.S Then
+        If e.Control And e.KeyCode = Keys.S AndAlso SaveButtonItem.Enabled Then
             SaveButtonItem_Click(SaveButtonItem, EventArgs.Empty)
         End If
 
