@@ -243,7 +243,7 @@ Public Class Tab
 
                 B.KeyTips = New Dictionary(Of Languages, String)
                 If Not String.IsNullOrEmpty(subItem.KeyTips) Then
-                    B.KeyTips.Add(Languages.English, subItem.KeyTips)
+                    B.KeyTips.Add(CType(CType(My.MyApplication.Provider, GartaNia.Fundamentals.Model.Provider).CurrentUser.Language, Languages), subItem.KeyTips)
                 End If
 
                 button.Buttons.Add(B)
@@ -329,10 +329,11 @@ Public Class Tab
 
         ' Save errors propagate to the caller; only a failure to open the file is reported in a
         ' message box.
-        Workbook.Save("c:\test.xls")
+        Dim exportPath As String = System.IO.Path.Combine(System.IO.Path.GetTempPath(), System.IO.Path.GetRandomFileName() + ".xls")
+        Workbook.Save(exportPath)
         Try
             ' UseShellExecute opens the file with the program associated with its extension.
-            System.Diagnostics.Process.Start(New System.Diagnostics.ProcessStartInfo With {.FileName = "c:\test.xls", .WindowStyle = ProcessWindowStyle.Normal, .CreateNoWindow = False, .UseShellExecute = True})
+            System.Diagnostics.Process.Start(New System.Diagnostics.ProcessStartInfo With {.FileName = exportPath, .WindowStyle = ProcessWindowStyle.Normal, .CreateNoWindow = False, .UseShellExecute = True})
         Catch ex As Exception
             Common.MyApplication.MsgBox(ex.ToString, MsgBoxStyle.OkOnly, Nothing, Nothing, "")
         End Try
