@@ -223,16 +223,17 @@ Namespace My
             ' This limit is passed to TrackIfSlow and used for the performance thresholds below.
             ' The whole job is reported only from 10000 ms, twice this value.
             Dim timeLimit_ms As Integer = 5000 ' 5 seconds
+            Dim providerLocal As GartaNia.Fundamentals.Model.Providers.WebService.Provider = Nothing
 
 
+            ' The shared flag keeps a second DoWork from running over the first, even from
+            ' another worker instance. It is set after this check and cleared in the outer
+            ' Finally.
+            If IsBackGroundJobRunning Then
+                Track("Exit from SendEvent_DoWork because already running")
+                Exit Sub
+            End If
             Try
-                ' The shared flag keeps a second DoWork from running over the first, even from
-                ' another worker instance. It is set after this check and cleared in the outer
-                ' Finally.
-                If IsBackGroundJobRunning Then
-                    Track("Exit from SendEvent_DoWork because already running")
-                    Exit Sub
-                End If
                 IsBackGroundJobRunning = True
 
                 Track("SendEvent_DoWork: Start")
@@ -275,8 +276,8 @@ Namespace My
                 With CustomBackgroundWorker
 
                     ' Uploads and local updates use this clone, which is disposed at the end of
-                    ' the block.
-                    Dim providerLocal As GartaNia.Fundamentals.Model.Providers.WebService.Provider = GartaNia.Client.Common.MyApplication.Provider.Clone()
+                    ' the job.
+                    providerLocal = GartaNia.Client.Common.MyApplication.Provider.Clone()
 
                     CheckExtendedInfoFromServer()
 
@@ -463,8 +464,19 @@ Namespace My
 
                 End With
             Catch ex2 As Exception
+                Try
+                    Dim providerClone As GartaNia.Fundamentals.Model.Providers.WebService.Provider = My.Application.Provider.Clone
+                    GartaNia.Fundamentals.Model.Log.LogException.LogFromClient(providerClone, ex2.ToString(), isNecessaryToSave:=True)
+                    If Not providerClone Is Nothing Then providerClone.Dispose()
+                    providerClone = Nothing
+                Catch ex4 As Exception
 
+                End Try
             Finally
+                If Not providerLocal Is Nothing Then
+                    DirectCast(providerLocal, IDisposable).Dispose()
+                End If
+                providerLocal = Nothing
                 ' Cleared on every exit from the job so that a later CustomStart run is not turned
                 ' away.
                 IsBackGroundJobRunning = False
