@@ -213,7 +213,7 @@ Namespace My
             If Label.LabelsAreLoaded() Then
                 MenuItemHide = New MenuItem(Label.GetLabel("@General_MinimizeToTray"))
             Else
-                MenuItemHide = New MenuItem("@General_MinimizeToTray")
+                MenuItemHide = New MenuItem("Minimize to tray")
             End If
             MenuItemHide.Visible = False
             AddHandler MenuItemHide.Click, AddressOf Hide_Click
