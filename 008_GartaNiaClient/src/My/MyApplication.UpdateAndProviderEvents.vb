@@ -196,9 +196,14 @@ Namespace My
                 serverVersionStr = "'Version number cannot be retrieved'"
             End Try
 
-            If updateAvailable Then Return True
+            If updateAvailable Then
+                serverVersion = serverVersionStr
+                Return True
+            End If
 
-            Return CheckForClientHotfix(provider, serverVersionStr)
+            Dim hotfixAvailable As Boolean = CheckForClientHotfix(provider, serverVersionStr)
+            serverVersion = serverVersionStr
+            Return hotfixAvailable
 
         End Function
 
@@ -352,6 +357,7 @@ Namespace My
                     End If
                 End If
             Catch ex As Exception
+                LogException.LogFromClient(provider, ex, False)
                 clientDir = String.Empty
             End Try
 
