@@ -583,6 +583,7 @@ Namespace My
                 mustShowPassswordDialog = Not Provider.AdministratorLogonResult = Enums.AdministratorLogonResult.AdministratorPasswordNotSet
 
                 ' Free the provider because it will be redefined (yes, protperties are public)
+                Provider.Dispose()
                 Provider = Nothing
 
                 Dim administrationDialogMode As Client.Forms.AdministrationLogonDlgModes
@@ -622,6 +623,8 @@ Namespace My
                             Client.Common.MyApplication.MsgBox(Label.GetLabel("@General_PasswordNotSetPleaseSetThePassword"))
                             dialog.AdministrationDialogMode = Client.Forms.AdministrationLogonDlgModes.RunAtFirstTime
                         End If
+                        Provider.Dispose()
+                        Provider = Nothing
                     Else
                         ' If the dialog result is not OK, then this means that the user canceled the login/change password
                         ' In this case the application will be shutdown.
