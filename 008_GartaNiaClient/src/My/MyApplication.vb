@@ -284,6 +284,7 @@ Namespace My
                 End Try
 
                 Msg.ShowDialog()
+                Msg.Dispose()
 
             End If
 
