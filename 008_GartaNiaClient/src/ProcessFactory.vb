@@ -102,7 +102,7 @@ Public Class ProcessUrlStrategy
     End Sub
 
     Private Function GetUrlWithHttp(ByVal url As String) As String
-        If Not url.StartsWith("http://") AndAlso Not url.StartsWith("https://") AndAlso Not url.StartsWith("ftp://") Then
+        If Not url.StartsWith("http://", StringComparison.OrdinalIgnoreCase) AndAlso Not url.StartsWith("https://", StringComparison.OrdinalIgnoreCase) AndAlso Not url.StartsWith("ftp://", StringComparison.OrdinalIgnoreCase) Then
             Return "http://" & url
         End If
         Return url
