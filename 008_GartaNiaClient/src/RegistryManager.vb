@@ -48,6 +48,7 @@ Public Class RegistryManager
             'in app.manifest - more investigation is required
             Dim olkVersion As String = registryKey.GetValue(String.Empty).ToString()
             currentVersion = olkVersion.Substring(olkVersion.LastIndexOf(".") + 1) & ".0"
+            registryKey.Close()
         End If
         Return currentVersion
     End Function
@@ -99,11 +100,15 @@ Public Class RegistryManager
             End If
 
             'Enforce that addin is not disabled from Local Machine
-            Dim registerKeyLocalMachine As RegistryKey = Registry.LocalMachine.CreateSubKey(GARTANIA_OUTLOOK_ADDIN_REGISTRYKEY)
-            If Not registerKeyLocalMachine Is Nothing Then
-                registerKeyLocalMachine.SetValue(ADDIN_LOADBEHAVIOUR_VALUENAME, 3, RegistryValueKind.DWord) 'Loaded, Load at startup
-                registerKeyLocalMachine.Close()
-            End If
+            Try
+                Dim registerKeyLocalMachine As RegistryKey = Registry.LocalMachine.CreateSubKey(GARTANIA_OUTLOOK_ADDIN_REGISTRYKEY)
+                If Not registerKeyLocalMachine Is Nothing Then
+                    registerKeyLocalMachine.SetValue(ADDIN_LOADBEHAVIOUR_VALUENAME, 3, RegistryValueKind.DWord) 'Loaded, Load at startup
+                    registerKeyLocalMachine.Close()
+                End If
+            Catch localMachineEx As UnauthorizedAccessException
+            Catch localMachineSecurityEx As System.Security.SecurityException
+            End Try
 
             Dim gartaNiaRegistryKey_NotificationCenter As RegistryKey = Registry.CurrentUser.CreateSubKey(OUTLOOK_ADDIN_REGISTRYKEY)
             If Not gartaNiaRegistryKey_NotificationCenter Is Nothing Then
