@@ -218,7 +218,7 @@ Public Class RelatedSynonyms
             For Each otherRow As DataGridViewRow In RelatedSynonymsGrid.Rows
                 If row.Index <> otherRow.Index Then
                     ' The comparison ignores case, so "Car" and "car" count as duplicates.
-                    If String.Compare(word, CType(otherRow.Cells(WordColumn.Index).Value, String), True) = 0 Then
+                    If String.Compare(word, If(CType(otherRow.Cells(WordColumn.Index).Value, String), String.Empty).Trim(), True) = 0 Then
                         result = False
                         ErrorProvider.SetError(Me, Label.GetLabel("@General_DuplicatedRowsAreNotAllowed"))
                         Exit For
@@ -293,6 +293,9 @@ Public Class RelatedSynonyms
         ' AddedSynonyms.
         If Synonyms.Contains(selectedSynonym) Then
             DeletedSynonyms.Add(selectedSynonym)
+            If EditedSynonyms.Contains(selectedSynonym) Then
+                EditedSynonyms.Remove(selectedSynonym)
+            End If
         Else
             If AddedSynonyms.Contains(selectedSynonym) Then
                 AddedSynonyms.Remove(selectedSynonym)
