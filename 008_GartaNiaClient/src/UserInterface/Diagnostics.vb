@@ -248,7 +248,7 @@ Public Class Diagnostics
     ''' <summary>
     ''' Moves the selection by increment and clamps it to the list ends. For example, with 4 items
     ''' and index 2 selected, +1 gives 3, which is at the end (3 &gt;= 4 - 1), so Forward is
-    ''' disabled. Steps that stay inside the list leave the buttons as they are. It does nothing
+    ''' disabled. Steps that stay inside the list enable both buttons. It does nothing
     ''' when no row is selected.
     ''' </summary>
     Private Sub ScrollDiagnosticsItem(ByRef diagnosticsListView As ListViewEx, ByVal increment As Integer)
@@ -263,6 +263,9 @@ Public Class Diagnostics
             ElseIf selectedIndex <= 0 Then
                 selectedIndex = 0
                 BackButtonItem.Enabled = False
+                ForwardButtonItem.Enabled = True
+            Else
+                BackButtonItem.Enabled = True
                 ForwardButtonItem.Enabled = True
 
             End If
