@@ -105,11 +105,14 @@ Namespace UserInterface.Forms
 
             Try
                 ' Initialize OLE if not already done
-                Dim hr = OleInitialize(IntPtr.Zero)
-                ' S_FALSE means OLE was already initialized on this thread. Both results need a
-                ' matching OleUninitialize, which Dispose makes.
-                _isOleInitialized = (hr = S_OK OrElse hr = S_FALSE)
-                If Not _isOleInitialized Then Return False
+                Dim hr As Integer
+                If Not _isOleInitialized Then
+                    hr = OleInitialize(IntPtr.Zero)
+                    ' S_FALSE means OLE was already initialized on this thread. Both results need a
+                    ' matching OleUninitialize, which Dispose makes.
+                    _isOleInitialized = (hr = S_OK OrElse hr = S_FALSE)
+                    If Not _isOleInitialized Then Return False
+                End If
 
                 ' OLE holds a reference to this object until RevokeDragDrop is called.
                 hr = RegisterDragDrop(_control.Handle, Me)
@@ -346,7 +349,7 @@ Namespace UserInterface.Forms
                     ' OnDrop handlers on this path run on a thread-pool thread, not the UI thread,
                     ' so handlers that touch controls must marshal back themselves. The task is
                     ' not awaited, and HandleOnAsyncDrop catches handler exceptions itself.
-                    System.Threading.Tasks.Task.Run(Sub() HandleOnAsyncDrop(asyncCapability, args))
+                    System.Threading.Tasks.Task.Run(Sub() HandleOnAsyncDrop(asyncCapability, args, allowedEffects, preferredEffect))
 
                     ' Async: set effect optimistically here and raise event from the Task
                     pdwEffect = CType(preferredEffect, UInteger)
@@ -380,10 +383,13 @@ Namespace UserInterface.Forms
         ''' <param name="asyncCapability">The async capability object from the data source.</param>
         ''' <param name="args">The pre-populated event args.</param>
         Private Sub HandleOnAsyncDrop(asyncCapability As IDataObjectAsyncCapability,
-                                      args As AsyncDragEventArgs)
+                                      args As AsyncDragEventArgs,
+                                      allowedEffects As DragDropEffects,
+                                      preferredEffect As DragDropEffects)
             Try
                 RaiseEvent OnDrop(Me, args)
-                asyncCapability?.EndOperation(S_OK, Nothing, CType(args.Effect, UInteger))
+                Dim returnEffect = ValidateEffect(args.Effect, allowedEffects, preferredEffect)
+                asyncCapability?.EndOperation(S_OK, Nothing, CType(returnEffect, UInteger))
             Catch ex As Exception
                 ' A handler exception is reported to the source as E_FAIL with no effect.
                 asyncCapability?.EndOperation(E_FAIL, Nothing, DROPEFFECT_NONE)
