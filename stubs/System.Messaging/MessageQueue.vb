@@ -57,6 +57,14 @@ Public Class MessageQueue
         Loop
     End Function
 
+    ''' <summary>A queue holds nothing open between calls: each message is a file, opened and closed as it is read.</summary>
+    Public Sub Close()
+    End Sub
+
+    Public Sub Dispose()
+        Close()
+    End Sub
+
     Public Sub Purge()
         For Each f As String In Files()
             IO.File.Delete(f)

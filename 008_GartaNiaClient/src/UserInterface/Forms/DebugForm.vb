@@ -225,6 +225,12 @@ Public Class DebugForm
     End Sub
 
     Private Sub DebugForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        ServiceTraceTimer.Enabled = False
+        If Queue IsNot Nothing Then
+            Queue.Close()
+            Queue.Dispose()
+            Queue = Nothing
+        End If
     End Sub
 End Class
 End Namespace
