@@ -142,6 +142,12 @@ Partial Public Class GartaNiaExplorer
                         objOUAction.Job = Job.SERVER_FEVOUIRITE_ADD_CONTENT
                     End If
 
+                    If count > 1 Then
+                        GetActionBaseFromListOUItems(objOUAction, Me.CurrentOUTreeExplorer.SelectedItems)
+                    Else
+                        GetActionBaseFromOUItem(objOUAction)
+                    End If
+
                     If objOUAction Is Nothing OrElse Not FavouriteContentAction.CheckType(objOUAction.Type) Then
                         Return DialogResult.Cancel
                     Else
