@@ -47,7 +47,7 @@ Partial Public Class GartaNiaExplorer
 
 
                     Dim selectedTab As RibbonTabEnumItem = Me.GetRibbonTabEnumItemByMainRibbonSelectedTab()
-                    If selectedTab = 0 AndAlso selectedTab = RibbonTabEnumItem.MediaTabItem Then
+                    If selectedTab <> 0 AndAlso selectedTab <> RibbonTabEnumItem.MediaTabItem Then
                         Return returnValue
                     End If
                     ' When the tree has focus and a node is selected, the hotkey opens nothing and
