@@ -58,6 +58,7 @@ Partial Public Class GartaNiaExplorer
             If Not LayoutControlForViewBarAndCrumbBar.IsDisposed Then
                 LayoutControlForViewBarAndCrumbBar.Visible = True
             Else
+                DocumentAreaTableLayoutPanel.ResumeLayout(False)
                 Return
             End If
         End If
@@ -69,6 +70,7 @@ Partial Public Class GartaNiaExplorer
             If Not ShowHideViewBarPictureBox.IsDisposed Then
                 ShowHideViewBarPictureBox.Visible = True
             Else
+                DocumentAreaTableLayoutPanel.ResumeLayout(False)
                 Return
             End If
         End If
@@ -78,6 +80,7 @@ Partial Public Class GartaNiaExplorer
             If Not BackForwardNavigationControl.IsDisposed Then
                 BackForwardNavigationControl.Visible = True
             Else
+                DocumentAreaTableLayoutPanel.ResumeLayout(False)
                 Return
             End If
         End If
@@ -107,6 +110,7 @@ Partial Public Class GartaNiaExplorer
             If Not TopTableLayoutPanel.IsDisposed Then
                 TopTableLayoutPanel.Visible = True
             Else
+                DocumentAreaTableLayoutPanel.ResumeLayout(False)
                 Return
             End If
         End If
