@@ -168,6 +168,8 @@ Partial Public Class GartaNiaExplorer
 
             SigningFunctionsActivitiesButtonItem.Enabled = envelope IsNot Nothing AndAlso envelope.MainDocumentHasPermissionDocumentView AndAlso envelope.MainDocumentParentFileHasPermissionFileView
 
+            SigningExplorer_CheckReactivateButton(envelope)
+
             ' Repaints the form so the new enabled states show at once. A failure here is
             ' swallowed so it cannot reach the outer Catch and disable the buttons.
             Try
@@ -181,9 +183,34 @@ Partial Public Class GartaNiaExplorer
             ' When the selection cannot be evaluated, no envelope action is offered.
             SigningFunctionsAbortButtonItem.Enabled = False
             SigningFunctionsActivitiesButtonItem.Enabled = False
+            SigningFunctionsReactivateButtonItem.Enabled = False
             LogException.LogFromClient(MyApplication.Provider, ex, True)
         End Try
 
+    End Sub
+
+    Private Sub SigningExplorer_CheckReactivateButton(envelope As Envelope)
+        SigningFunctionsReactivateButtonItem.Enabled = False
+        If envelope IsNot Nothing AndAlso envelope.MainDocumentHasPermissionDocumentView AndAlso envelope.MainDocumentParentFileHasPermissionFileView Then
+            If envelope.Status = EnvelopeStatus.EXPIRED AndAlso envelope.SubStatus = EnvelopeSubStatus.ABORTED Then
+                SigningFunctionsReactivateButtonItem.Enabled = True
+                SigningFunctionsReactivateButtonItem.Text = GetLabel("@Sign_Reactivate")
+                SigningFunctionsReactivateButtonItem.Tooltip = SigningFunctionsReactivateButtonItem.Text
+                SigningFunctionsReactivateButtonItem.ButtonDescription = GetLabel("@Sign_ReactivateEnvelope")
+                SigningFunctionsReactivateButtonItem.Image = My.Resources.ReactivateSigning_32x32
+                SigningFunctionsReactivateButtonItem.Stretch = True
+                RecalcRibbonPanel(SigningRibbonPanel, SigningMainRibbonBar, False, True, True)
+            End If
+            If envelope.Status = EnvelopeStatus.WAITING_FOR_SIGNATURE OrElse envelope.Status = EnvelopeStatus.ACTIVATED Then
+                SigningFunctionsReactivateButtonItem.Enabled = True
+                SigningFunctionsReactivateButtonItem.Text = GetLabel("@Sign_ExtendDeadlineLabel")
+                SigningFunctionsReactivateButtonItem.Tooltip = SigningFunctionsReactivateButtonItem.Text
+                SigningFunctionsReactivateButtonItem.ButtonDescription = GetLabel("@Sign_ExtendExpirationDate")
+                SigningFunctionsReactivateButtonItem.Image = My.Resources.ExtendDeadline_32x32
+                SigningFunctionsReactivateButtonItem.Stretch = True
+                RecalcRibbonPanel(SigningRibbonPanel, SigningMainRibbonBar, False, True, True)
+            End If
+        End If
     End Sub
 
     Private Sub SigningFunctionsReactivateButtonItem_click(sender As Object, e As EventArgs) Handles SigningFunctionsReactivateButtonItem.Click
@@ -192,7 +219,7 @@ Partial Public Class GartaNiaExplorer
         Dim selectedEnvelope As Envelope = SigningGetSelectedEnvelope(selectedRow)
 
         If selectedEnvelope IsNot Nothing Then
-            Dim reactivateEnvelopeForm As New ReactivateEnvelopeDialog
+            Using reactivateEnvelopeForm As New ReactivateEnvelopeDialog
             ' This is read before the dialog runs. After OK, the row shows the envelope's
             ' StatusString as it stands then. Reactivating an expired envelope disables the
             ' button, while a deadline extension leaves it enabled.
@@ -203,6 +230,7 @@ Partial Public Class GartaNiaExplorer
                 selectedRow.Cells.Item(0).Value = selectedEnvelope.StatusString
                 If isAbort Then SigningFunctionsReactivateButtonItem.Enabled = False
             End If
+            End Using
         End If
     End Sub
 
