@@ -106,7 +106,7 @@ Namespace UserInterface.Forms
                         If ((webServerException.ServerException IsNot Nothing) AndAlso
                             (Not (String.IsNullOrEmpty(webServerException.ServerException.MessageLong)))) Then
 
-                            serverExceptionMsg = webServerException.ServerException.InnerException.MessageLong
+                            serverExceptionMsg = webServerException.ServerException.MessageLong
                         End If
                     End If
 
