@@ -691,7 +691,7 @@ Partial Public Class GartaNiaExplorer
 
         End Try
 
-        Return True
+        Return False
 
     End Function
 
