@@ -563,7 +563,7 @@ exitSub:
                 Dim path As GartaNiaObjectList(Of NodeBase) = New GartaNiaObjectList(Of NodeBase)  ' Need to declare to recognize items that have NotificationFolder nodes as the root instead of the user tasks combiner node
                 path = NodeBase.GetTreePath(My.MyApplication.Provider, document.Id, NodeType.Document, NodeType.Document)
 
-                If (Common.MyApplication.ApplicationUserPreferences.EmailGroup = EmailGroupType.NotJounalizedDailyMail) Then
+                If (Common.MyApplication.ApplicationUserPreferences.EmailGroup = EmailGroupType.NotJounalizedDailyMail) AndAlso (path IsNot Nothing) AndAlso (path.Count > 0) Then
                     Dim lastPathItem As NodeBase = path.Last()
                     If (lastPathItem.NodeType = NodeType.Document) Then
                         If (lastPathItem.Id = document.Id) Then
