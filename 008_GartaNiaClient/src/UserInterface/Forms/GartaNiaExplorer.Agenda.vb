@@ -306,6 +306,7 @@ Partial Public Class GartaNiaExplorer
             ' the refresh below sees its result.
             Dim modeForm As New Agenda.AgendaMeetingModeForm(AgendaExplorer.SelectedMeeting) With {.Visible = False}
             modeForm.ShowDialog(Me)
+            modeForm.Dispose()
 
             ' An open meeting editor is reloaded as a whole. Otherwise only the meeting's row in
             ' the list is refreshed.
