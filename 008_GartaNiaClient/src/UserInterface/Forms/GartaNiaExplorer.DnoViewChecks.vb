@@ -124,7 +124,7 @@ Partial Public Class GartaNiaExplorer
 
                             message = GartaNia.Client.Label.GetLabel("@Agenda_NoPermissionsAccessOutbox", {document.Number})
                         End If
-                    ElseIf document.AgendaItem.FolderType = Fundamentals.Enums.AgendaCommitteeChild.Outbox Then
+                    ElseIf document.AgendaItem.FolderType = Fundamentals.Enums.AgendaCommitteeChild.FixedItems Then
                         If Not GartaNia.Functions.Agenda.AgendaFunctions.IsCurrentUserAllowedToSeeFixedItemsFolder(Common.MyApplication.Provider, committeeId) Then
                             result = False
 
@@ -281,7 +281,7 @@ Partial Public Class GartaNiaExplorer
     Private Sub ShowErrorMessage(ByVal progress As GartaNia.Client.App.RunningProcess, prompt As String, title As String, messageBoxIcon As MessageBoxIcon)
 
         System.Windows.Forms.Application.DoEvents()
-        Dim style As MsgBoxStyle = MsgBoxStyle.Critical + MsgBoxStyle.OkOnly
+        Dim style As MsgBoxStyle = MsgBoxStyle.OkOnly Or messageBoxIcon
 
         If Not (progress Is Nothing) Then
             progress.EndIfProgressRunning()
