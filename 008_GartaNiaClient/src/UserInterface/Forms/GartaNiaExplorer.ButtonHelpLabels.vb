@@ -307,7 +307,7 @@ Namespace UserInterface.Forms
 
             'Dolda användare
             Me.ABHideUserButtonItem.ButtonDescription = Label.GetLabel("@Help_HideUsers")
-            Me.ABDetachGroupButtonItem.HelpPath = "GartaNiaUsers"
+            Me.ABHideUserButtonItem.HelpPath = "GartaNiaUsers"
 
             Me.ABEnableDisableContactButtonItem.ButtonDescription = Label.GetLabel("@Help_DisableUser")
             Me.ABEnableDisableContactButtonItem.HelpPath = "DisableContacts"
