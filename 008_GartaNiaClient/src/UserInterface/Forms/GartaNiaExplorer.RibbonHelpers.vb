@@ -212,6 +212,7 @@ Partial Public Class GartaNiaExplorer
                 widthTrying += 20
             Next
         End If
+        graphics.Dispose()
         Dim borderWidth As Integer
         Dim borderHeight As Integer
 
@@ -477,6 +478,8 @@ Partial Public Class GartaNiaExplorer
         If Me.SigningRibbonPanel.Enabled Then RibbonPanel_SetAllChildRibbonBarsShortcutsEnabled(Me.SigningRibbonPanel)
 
         If Me.OneDriveRibbonPanel.Enabled Then RibbonPanel_SetAllChildRibbonBarsShortcutsEnabled(Me.OneDriveRibbonPanel)
+
+        If Me.DigitalPostRibbonPanel.Enabled Then RibbonPanel_SetAllChildRibbonBarsShortcutsEnabled(Me.DigitalPostRibbonPanel)
 
         'enable/disable some ribbonbars and its ribbonbuttons depending on their memberstates, which can be changed by several other events as well
         If Not Me.AddressRibbonPanel.Enabled Then
