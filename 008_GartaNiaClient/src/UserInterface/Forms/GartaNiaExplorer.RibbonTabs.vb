@@ -487,7 +487,7 @@ Namespace UserInterface.Forms
                 End If
                 ' Zero or negative ids mean "no personal view". The node recomputes its own column
                 ' view instead of taking the id.
-                If selectedAbExplorerView.ExplorerViewId > 0 Then
+                If Not selectedAbExplorerView Is Nothing AndAlso selectedAbExplorerView.ExplorerViewId > 0 Then
                     selectedVirtualNode.ColumnView = selectedAbExplorerView.ExplorerViewId
                 Else
                     selectedVirtualNode.UpdateColumnView()
