@@ -225,11 +225,13 @@ Namespace UserInterface.Forms
                                 Action.ShortcutParentContactId = ContactItem.ShortcutParentContactId
                             ElseIf JobType = Job.AttachCompanyToContact Then 'Here -> attach company to contacts
                                 ' #5.4.3.4-06 Enhance attach of company to person by implementing ribbon bar approach 10/08/2010
-                                Dim Company As NodeBase = CType(ContactTree.SelectedNode.Tag, NodeBase)
+                                Dim Company As NodeBase = TryCast(ContactTree.SelectedNode.Tag, NodeBase)
                                 'The Person Entity table id is 'AddressBookPerson'and the company is 'AddressBookOrganization'
                                 'So the Shortcut in case of attach person to company is the person TableId.
                                 Action.ShortcutParentTableId = 25
-                                Action.ShortcutParentContactId = Company.Id
+                                If Company IsNot Nothing Then
+                                    Action.ShortcutParentContactId = Company.Id
+                                End If
                             ElseIf JobType = Job.AttachContactsToCompany Then
                                 ' The first selected contact becomes the shortcut parent that the
                                 ' other contacts are attached to.
