@@ -260,11 +260,11 @@ Namespace UserInterface.Forms
                     Not abType = UI.GartaniaTreeView.ContactTypeTreeView.CurrentTypeNode.FastSearch AndAlso
                     Not abType = UI.GartaniaTreeView.ContactTypeTreeView.CurrentTypeNode.AdvancedSearch Then
                     ' Update related projects
-                    ABShowRelatedProjectsButtonItem.Enabled = ContactGroupExplorer.AllowShowRelatedProjects AndAlso
+                    ABShowRelatedProjectsButtonItem.Enabled = Not ContactGroupExplorer Is Nothing AndAlso ContactGroupExplorer.AllowShowRelatedProjects AndAlso
                         Not {UI.GartaniaTreeView.ContactTypeTreeView.CurrentTypeNode.None, UI.GartaniaTreeView.ContactTypeTreeView.CurrentTypeNode.Root}.Contains(abType)
 
                     ' Update related documents
-                    ABShowRelatedDocumentsButtonItem.Enabled = ContactGroupExplorer.AllowShowRelatedDocuments AndAlso
+                    ABShowRelatedDocumentsButtonItem.Enabled = Not ContactGroupExplorer Is Nothing AndAlso ContactGroupExplorer.AllowShowRelatedDocuments AndAlso
                         Not {UI.GartaniaTreeView.ContactTypeTreeView.CurrentTypeNode.None, UI.GartaniaTreeView.ContactTypeTreeView.CurrentTypeNode.Root}.Contains(abType)
 
                     ABContactViewsButtonItem.Enabled = True
