@@ -292,7 +292,7 @@ Partial Public Class GartaNiaExplorer
             ' they depend on the selected row in the list. For example, with RowsCount = 5, row 0
             ' disables Move Up and row 4 disables Move Down.
             If AgendaTree.Focused AndAlso treeNode IsNot Nothing Then
-                AgendaSortByNameGartaNiaRibbonButton.Enabled = treeNode.HasChildNodes
+                AgendaSortByNameGartaNiaRibbonButton.Enabled = treeNode.HasChildNodes AndAlso HasAgendaAdminPermission()
                 AgendaSortMoveUpGartaNiaRibbonButton.Enabled = folderIsSelected AndAlso treeNode.PrevNode IsNot Nothing AndAlso HasAgendaAdminPermission()
                 AgendaSortMoveDownGartaNiaRibbonButton.Enabled = folderIsSelected AndAlso treeNode.NextNode IsNot Nothing AndAlso HasAgendaAdminPermission()
             Else
