@@ -151,7 +151,7 @@ Partial Public Class GartaNiaExplorer
             actionBase.Id = 0
             actionBase.Name = CType(groupNode, NodeBase).Name
             actionBase.ParentId = CType(groupNode, NodeBase).Id
-            actionBase.ParentType = CType(groupNode, NodeBase).ParentNodeType
+            actionBase.ParentType = NodeType.UserGroupNode
             actionBase.Type = NodeType.UserGroupNode
             actionBase.Job = Job.DeleteUserFromGroup
 
@@ -814,14 +814,19 @@ Partial Public Class GartaNiaExplorer
     ''' </summary>
     Private Sub GetActionBaseFromABRelateProjectsExplorer(ByRef actionBase As ActionBase)
         If Not IsOUExplorerSelectedAndFocused() OrElse _
-            CurrentOUTreeExplorer.SelectedItems IsNot Nothing OrElse _
+            CurrentOUTreeExplorer.SelectedItems Is Nothing OrElse _
              CurrentOUTreeExplorer.ExplorerType <> OUTreeExplorer.ExplorerTypeEnum.Person Then
 
             actionBase = Nothing
             Return
         End If
 
-        Dim selectedOuItem As OUItem = Nothing
+        Dim selectedOuItem As OUItem = CurrentOUTreeExplorer.SelectedItems.FirstOrDefault()
+
+        If selectedOuItem Is Nothing Then
+            actionBase = Nothing
+            Return
+        End If
 
         actionBase.Tree = VisibleTree
         actionBase.Explorer = CurrentHierarchyItemExplorer
