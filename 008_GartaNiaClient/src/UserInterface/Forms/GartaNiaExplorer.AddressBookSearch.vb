@@ -276,23 +276,23 @@ Partial Public Class GartaNiaExplorer
                                     End If
                                     Select Case resolution
                                         Case 0
-                                            If TypeNode.CompanyIcon IsNot Nothing Then
-                                                If TypeNode.CompanyIcon.Image16x16 IsNot Nothing Then
-                                                    Return TypeNode.CompanyIcon.Image16x16
+                                            If TypeNode.ListIcon IsNot Nothing Then
+                                                If TypeNode.ListIcon.Image16x16 IsNot Nothing Then
+                                                    Return TypeNode.ListIcon.Image16x16
                                                 End If
                                             End If
 
                                         Case 1
-                                            If TypeNode.CompanyIcon IsNot Nothing Then
-                                                If TypeNode.CompanyIcon.Image24x24 IsNot Nothing Then
-                                                    Return TypeNode.CompanyIcon.Image24x24
+                                            If TypeNode.ListIcon IsNot Nothing Then
+                                                If TypeNode.ListIcon.Image24x24 IsNot Nothing Then
+                                                    Return TypeNode.ListIcon.Image24x24
                                                 End If
                                             End If
 
                                         Case 2
-                                            If TypeNode.CompanyIcon IsNot Nothing Then
-                                                If TypeNode.CompanyIcon.Image32x32 IsNot Nothing Then
-                                                    Return TypeNode.CompanyIcon.Image32x32
+                                            If TypeNode.ListIcon IsNot Nothing Then
+                                                If TypeNode.ListIcon.Image32x32 IsNot Nothing Then
+                                                    Return TypeNode.ListIcon.Image32x32
                                                 End If
                                             End If
                                     End Select
