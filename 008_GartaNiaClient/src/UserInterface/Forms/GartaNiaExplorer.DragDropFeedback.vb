@@ -266,9 +266,13 @@ Partial Public Class GartaNiaExplorer
                     ' Segments are measured in bold until one has a non-zero width, then in
                     ' regular. The widest segment plus 3 pixels sets the label width.
                     If maxDimention = 0 Then
-                        curDimention = TextRenderer.MeasureText(aLabels(i), New Font("Segoe UI", 9, FontStyle.Bold, GraphicsUnit.Point, CType(0, Byte))).Width
+                        Using measureFont As New Font("Segoe UI", 9, FontStyle.Bold, GraphicsUnit.Point, CType(0, Byte))
+                            curDimention = TextRenderer.MeasureText(aLabels(i), measureFont).Width
+                        End Using
                     Else
-                        curDimention = TextRenderer.MeasureText(aLabels(i), New Font("Segoe UI", 9, FontStyle.Regular, GraphicsUnit.Point, CType(0, Byte))).Width
+                        Using measureFont As New Font("Segoe UI", 9, FontStyle.Regular, GraphicsUnit.Point, CType(0, Byte))
+                            curDimention = TextRenderer.MeasureText(aLabels(i), measureFont).Width
+                        End Using
                     End If
                     If curDimention > maxDimention Then maxDimention = curDimention
                 Next
