@@ -130,9 +130,12 @@ Namespace UserInterface.Forms
                         WaitAccessibilityBeforeCheckIn(FirstFileName)
                         Dim FirstFileNoSuffix As String = Path.GetFileNameWithoutExtension(FirstFileName)
                         Dim FirstFileExtension As String = New FileInfo(FirstFileName).Extension
-                        files(indexFirst - 1) = FirstFileNoSuffix & nameIndex.ToString & FirstFileExtension
-
-                        nameIndex += 1
+                        Dim candidateName As String
+                        Do
+                            candidateName = FirstFileNoSuffix & nameIndex.ToString & FirstFileExtension
+                            nameIndex += 1
+                        Loop While files.Contains(candidateName, StringComparer.OrdinalIgnoreCase)
+                        files(indexFirst - 1) = candidateName
                     End If
                 Next
             Next
@@ -251,12 +254,13 @@ Namespace UserInterface.Forms
 
                         AddDnDTempoLog("GetOutlookAsFile - Creating file.")
                         Dim outputFile As System.IO.FileStream = System.IO.File.Create(destinationFilePath)
-
-                        AddDnDTempoLog("GetOutlookAsFile - Write to file.")
-                        currentBlockInfo.WriteTo(outputFile)
-
-                        AddDnDTempoLog("GetOutlookAsFile - Close file.")
-                        outputFile.Close()
+                        Try
+                            AddDnDTempoLog("GetOutlookAsFile - Write to file.")
+                            currentBlockInfo.WriteTo(outputFile)
+                        Finally
+                            AddDnDTempoLog("GetOutlookAsFile - Close file.")
+                            outputFile.Close()
+                        End Try
 
                         Dim OutlookExtensionMainMessageString As String = GartaNia.Fundamentals.Model.Setting.Values.GetOutlookExtensionMainMessageString
                         Dim messageExtensionNeedConvertion As Boolean = True 'OutlookExtensionMainMessageString "*.eml" # "*.msg"
