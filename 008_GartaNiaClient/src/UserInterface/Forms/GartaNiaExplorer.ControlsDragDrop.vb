@@ -135,16 +135,15 @@ Namespace UserInterface.Forms
 
                 AddDnDTempoLog("OUTree.DragDrop - 4")
 
-                ' The import part runs only for two or more paths. With exactly one path Count is
-                ' 1, the flag stays False, and the drop goes straight on to the tree-move checks
-                ' below.
-                Dim isDropedWindowsExplorerFiles As Boolean = filePathsElems IsNot Nothing AndAlso filePathsElems.Count > 1
+                ' The import part runs for one or more paths. With no path Count is 0, the flag
+                ' stays False, and the drop goes straight on to the tree-move checks below.
+                Dim isDropedWindowsExplorerFiles As Boolean = filePathsElems IsNot Nothing AndAlso filePathsElems.Count > 0
 
                 'IF we have multiple files dragged and dropped from Windows Explorer then we need to create a new document to import there content
 
                 Dim filesDestinationNode As Fundamentals.Model.Nodes.NodeBase = Nothing
                 If isDropedWindowsExplorerFiles Then
-                    ' filesDestinationNode is set only for multi-file drops. For any other drop it
+                    ' filesDestinationNode is set only for file drops. For any other drop it
                     ' stays Nothing.
                     filesDestinationNode = GetDestinationNodeForDnDImport(sender, e)
                 End If
@@ -309,10 +308,10 @@ Namespace UserInterface.Forms
                                                 'When as destination location a single file is selected (not a folder)
                                                 'then the dragged file will be an a version (when the extensions are adjacent)
                                                 Dim indexOfSepe As Integer = fileNames(0).LastIndexOf(".")
-                                                ' Same extraction as the version drop above:
-                                                ' "a.b.docx" gives ".docx". A dotless name throws,
-                                                ' and the drop ends in the Catch.
-                                                Dim fileExt As String = fileNames(0).Substring(indexOfSepe)
+                                                ' The extension keeps its dot:
+                                                ' "a.b.docx" gives ".docx". A dotless name gives
+                                                ' an empty extension.
+                                                Dim fileExt As String = If(indexOfSepe >= 0, fileNames(0).Substring(indexOfSepe), String.Empty)
 
                                                 Dim fileDestDocument As Fundamentals.Model.Document = Gartania.CacheHelperFunctions.DocumentCache.LoadById(Client.Common.MyApplication.Provider, filesDestinationNode.Id)
 
