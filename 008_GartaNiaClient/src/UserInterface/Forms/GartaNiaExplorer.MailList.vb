@@ -195,8 +195,9 @@ Namespace UserInterface.Forms
         End Sub
 
         Private Sub MailListMessagesFailedButtonItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MailListMessagesFailedButtonItem.Click
-            Dim failedMessagesForm As New UserInterface.MailList.FailedMessages()
-            failedMessagesForm.ShowDialog()
+            Using failedMessagesForm As New UserInterface.MailList.FailedMessages()
+                failedMessagesForm.ShowDialog()
+            End Using
 
         End Sub
 
@@ -241,7 +242,7 @@ Namespace UserInterface.Forms
             If eventArgs IsNot Nothing Then currentSearchFilter = eventArgs.SearchFilter
             If currentSearchFilter IsNot Nothing Then currentMailListTypeId = CInt(currentSearchFilter.MailListTypeId)
 
-            Dim wizardImportToMailList As New UserInterface.MailList.MailImportWizard(currentMailListTypeId)
+            Using wizardImportToMailList As New UserInterface.MailList.MailImportWizard(currentMailListTypeId)
             If wizardImportToMailList.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
                 Dim mailListType As Fundamentals.Model.MailList.MailListType = wizardImportToMailList.MailListType
                 If Not mailListType Is Nothing Then
@@ -262,6 +263,7 @@ Namespace UserInterface.Forms
 
                 End If
             End If
+            End Using
         End Sub
 
 
