@@ -91,6 +91,7 @@ Partial Public Class GartaNiaExplorer
 
         ' The display order pairs ascending and descending entries, so a list index follows this
         ' order, not the numbers in the ComboItem names.
+        SortComboBox.Items.Clear()
         SortComboBox.Items.AddRange(New Object() {ComboItem1, ComboItem2, ComboItem7, ComboItem3, ComboItem8, ComboItem9, ComboItem4, ComboItem10, ComboItem5})
         FillSearchResultCombobox()
     End Sub
@@ -98,6 +99,7 @@ Partial Public Class GartaNiaExplorer
 
     Private Sub FillSearchResultCombobox()
         Dim resultNumber As Integer = GetSearchResultNumber(SettingSearchResultMaximumNumber)
+        SearchResultNumberComboBox.Items.Clear()
         ' The first entry carries -1 for "use system settings". Its text shows the count the
         ' system setting resolves to, for example 1000 for ReturnedResults1000. The other entries
         ' carry the enum values.
