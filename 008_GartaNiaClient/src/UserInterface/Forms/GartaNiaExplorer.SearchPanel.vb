@@ -114,6 +114,7 @@ Partial Public Class GartaNiaExplorer
             SearchResultsMessage = String.Empty
         End If
 
+        SearchMoreResultsInfoMessage = String.Empty
         If moreResultsPresent AndAlso resultCount > 0 Then
             SearchMoreResultsInfoMessage = Label.GetLabel("@General_RefineSearch", resultCount.ToString())
             If _ListSearchStatistics IsNot Nothing AndAlso _IsListSearchProcessed AndAlso _ListSearchResults IsNot Nothing Then
@@ -151,6 +152,7 @@ Partial Public Class GartaNiaExplorer
         Else
             ' Neither a detailed nor a list result has statistics, so only a notice is shown.
             MsgBox(Label.GetLabel("@General_SearchStatisticsIsEmpty"), MsgBoxStyle.OkOnly, Nothing, Nothing)
+            measureInfoForm.Dispose()
             Exit Sub
         End If
 
@@ -160,6 +162,7 @@ Partial Public Class GartaNiaExplorer
         measureInfoForm.SearchResults = Me.SearchResultsMessage
         measureInfoForm.RefineResults = Me.SearchMoreResultsInfoMessage
         measureInfoForm.ShowDialog()
+        measureInfoForm.Dispose()
 
     End Sub
 
