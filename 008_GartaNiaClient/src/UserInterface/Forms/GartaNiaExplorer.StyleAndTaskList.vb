@@ -239,6 +239,7 @@ Partial Public Class GartaNiaExplorer
             If SigningButtonItem.Style <> eDotNetBarStyle.Office2007 Then
                 debugString &= vbCrLf & String.Format("SigningButtonItem.Style: {0}", SigningButtonItem.Style.ToString)
             End If
+            Debug_CheckColorTable = debugString
         End If
 
     End Function
