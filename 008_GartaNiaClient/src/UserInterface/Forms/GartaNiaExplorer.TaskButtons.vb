@@ -183,7 +183,7 @@ Namespace UserInterface.Forms
         ''' notification folder grid, or the task list itself from the tree.
         ''' </summary>
         Private Sub EditTaskButtonItem_Click(sender As Object, e As EventArgs) Handles TaskEditButtonItem.Click
-            If TaskList.Focused OrElse TaskList.TaskDataGridView.Focused Then
+            If TaskList IsNot Nothing AndAlso (TaskList.Focused OrElse TaskList.TaskDataGridView.Focused) Then
                 If TaskList IsNot Nothing And Notification IsNot Nothing Then
                     Call New Menu.ContextMenu.Runtime(
                         Fundamentals.Enums.Job.EditTask,
