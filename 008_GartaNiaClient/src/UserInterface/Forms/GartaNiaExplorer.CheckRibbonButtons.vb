@@ -69,7 +69,14 @@ Friend Sub CheckRibbonButtons(sender As Object, OUitem As OUItem, node As Node, 
             Dim currentEplorer As BaseClasses.ExplorerBase = CurrentExplorer
             Dim selectedMostRecentlyUsedId As MostRecentlyUsedId = MostRecentlyUsedId.Undefined
 
-            ' These are reset on every call before any early exit. Later branches may hide or
+            ' Called from a thread that does not own the ribbon controls, the method stops before
+            ' any control is changed, because Windows Forms controls must only be changed on their
+            ' own thread.
+            If UserMenuOrgItemContainer.InvokeRequired Then
+                Exit Sub
+            End If
+
+            ' These are reset on every call before the other early exits. Later branches may hide or
             ' disable them again.
             VersionsFormButtonItem.Enabled = True
             PortalLinkButtonItem.Visible = True
@@ -122,13 +129,6 @@ Friend Sub CheckRibbonButtons(sender As Object, OUitem As OUItem, node As Node, 
             Dim showVersionButtonItemViewCurrent As ShowVersionButtonItemView = ShowVersionButtonItemViewGetCurrent()
 
             SetButtonsBeforeCheckRibbon()
-
-            ' Called from a thread that does not own the ribbon controls, the method stops here,
-            ' because Windows Forms controls must only be changed on their own thread. The preview
-            ' update and SetButtonsBeforeCheckRibbon above have already run by then.
-            If UserMenuOrgItemContainer.InvokeRequired Then
-                Exit Sub
-            End If
 
             Dim theSelectedOUItems As List(Of OUItem) = GetSelectedOUItems()
 
@@ -473,9 +473,9 @@ multipleSelectionProcessDone:
                     node = OUTree.SelectedNode
                 ElseIf RecycleBinRibbonTabItem.Checked = True Then
                     node = OUTree.SelectedNode
-                    ' With search results shown in the recycle bin, the node's tag becomes an
-                    ' archive folder node, so the archive folder checks apply below.
-                    If ListSearchResults.Visible Then node.Tag = ArchiveFolderNode.Create(MyApplication.Provider)
+                    ' With search results shown in the recycle bin, a separate node tagged with an
+                    ' archive folder node is used, so the archive folder checks apply below.
+                    If ListSearchResults.Visible Then node = New Node() With {.Tag = ArchiveFolderNode.Create(MyApplication.Provider)}
                 ElseIf sender IsNot Nothing AndAlso TypeOf sender Is MediaExplorer Then
                     node = OUTree.SelectedNode
                 End If
