@@ -147,7 +147,7 @@ Namespace UserInterface.Forms
 
                     ' We check the permission only to save the performance.
                     ' Otherwise the processing of big selection takes a long time.
-                    Dim hasPermission As Boolean = Not MyApplication.Provider.IsAdmin
+                    Dim hasPermission As Boolean = True
 
                     ' Check the IsLinkedDocument (GartaNia document link) - should be applied for the same elements as document version. (Versions cannot be displayed)
                     For Each listItem In ouItemList
@@ -353,24 +353,26 @@ Namespace UserInterface.Forms
                 Dim notOuDocument As Boolean = True
                 Dim notStandAloneProjectBaseFolderNotes As Boolean = False
 
-                For Each listItem As OUItem In ouItemList
-                    If listItem IsNot Nothing Then
-                        Select Case listItem.Type
-                            Case NodeType.Project
-                            Case NodeType.InboxOutboxFolder
-                            Case Else
-                                If (listItem.Type = NodeType.Note Or listItem.Type = NodeType.NoteFolder) Then
-                                    notStandAloneProjectBaseFolderNotes = True
-                                Else
-                                    notOuDocument = False
-                                End If
-                        End Select
+                If ouItemList IsNot Nothing Then
+                    For Each listItem As OUItem In ouItemList
+                        If listItem IsNot Nothing Then
+                            Select Case listItem.Type
+                                Case NodeType.Project
+                                Case NodeType.InboxOutboxFolder
+                                Case Else
+                                    If (listItem.Type = NodeType.Note Or listItem.Type = NodeType.NoteFolder) Then
+                                        notStandAloneProjectBaseFolderNotes = True
+                                    Else
+                                        notOuDocument = False
+                                    End If
+                            End Select
 
-                        If Not (listItem.Type = NodeType.InboxOutboxFolder Or listItem.Type = NodeType.Note) Then
-                            notStandAloneNotes = True
+                            If Not (listItem.Type = NodeType.InboxOutboxFolder Or listItem.Type = NodeType.Note) Then
+                                notStandAloneNotes = True
+                            End If
                         End If
-                    End If
-                Next
+                    Next
+                End If
 
 
                 SendNumberToClipboardButtonItem.Visible = If(notOuDocument = False,
@@ -401,7 +403,7 @@ Namespace UserInterface.Forms
 
                 Me.DeleteButtonItem.Enabled = compoundSelection
 
-                If notStandAloneNotes Or ouItemList.Count = 0 Then
+                If notStandAloneNotes OrElse ouItemList Is Nothing OrElse ouItemList.Count = 0 Then
                     Me.VersionsButtonItem.Enabled = False
                 End If
 
