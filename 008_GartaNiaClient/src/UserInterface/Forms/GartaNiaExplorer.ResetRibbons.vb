@@ -293,7 +293,7 @@ Partial Public Class GartaNiaExplorer
         MediaTabItem.Visible = False
         ' Only an OrganizerItem skips the VirtualNode cast, so any other nodeBase reaching here
         ' must be a VirtualNode. Otherwise the cast fails.
-        If nodeBase IsNot Nothing And (nodeBase.NodeType = Fundamentals.Enums.NodeType.OrganizerItem OrElse CType(nodeBase, Fundamentals.Model.Nodes.VirtualNode).VirtualNodeType = Fundamentals.Enums.VirtualNodeType.RecycleBin) Then
+        If nodeBase IsNot Nothing AndAlso (nodeBase.NodeType = Fundamentals.Enums.NodeType.OrganizerItem OrElse CType(nodeBase, Fundamentals.Model.Nodes.VirtualNode).VirtualNodeType = Fundamentals.Enums.VirtualNodeType.RecycleBin) Then
             RecycleBinRibbonTabItem.Visible = True
             RecycleBinRibbonTabItem.Checked = True
             OrganisationTab.Checked = False
