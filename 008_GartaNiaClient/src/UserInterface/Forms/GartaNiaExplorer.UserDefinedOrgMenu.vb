@@ -142,7 +142,7 @@ Namespace UserInterface.Forms
                                             ribbonBarItem.Enabled = enabled
                                         End If
                                         If setRecursive Then
-                                            SetEnabledControlsWithChildren(ribbonBarItem, enabled, setRecursive)
+                                            SetEnabledControlsWithChildren(ribbonBarItem, enabled, setRecursive, enabledCustomSendTo, enableCopyURLToClipboard)
                                         End If
                                     End If
                                 Next
