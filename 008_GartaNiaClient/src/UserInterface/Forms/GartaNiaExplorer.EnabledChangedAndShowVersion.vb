@@ -98,15 +98,17 @@ Namespace UserInterface.Forms
                         Continue For
                     End If
                     Dim finded As Boolean = False
-                    For Each listItem As UserDefinedMenuItem In menu.ListItems
-                        If listItem.MenuItemId = id Then
-                            finded = True
-                            subButtonItem.Shortcuts.Clear()
-                            If listItem.KeyData > 0 Then
-                                subButtonItem.Shortcuts.Add(listItem.KeyData)
+                    If menu IsNot Nothing Then
+                        For Each listItem As UserDefinedMenuItem In menu.ListItems
+                            If listItem.MenuItemId = id Then
+                                finded = True
+                                subButtonItem.Shortcuts.Clear()
+                                If listItem.KeyData > 0 Then
+                                    subButtonItem.Shortcuts.Add(listItem.KeyData)
+                                End If
                             End If
-                        End If
-                    Next
+                        Next
+                    End If
 
                     If Not finded Then
                         s = String.Format("Not finded item menu for subButton {0}", subButtonItem.Text)
