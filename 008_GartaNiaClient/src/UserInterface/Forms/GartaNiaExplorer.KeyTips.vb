@@ -195,7 +195,7 @@ Namespace UserInterface.Forms
             MediaTabItem.KeyTips = "M"
             RecycleBinRibbonTabItem.KeyTips = "R"
 
-            MailListRibbonTabItem.KeyTips = "M"
+            MailListRibbonTabItem.KeyTips = "L"
 
             EPRibbonTabItem.KeyTips = "E"
             AgendaRibbonTabItem.KeyTips = "G"
