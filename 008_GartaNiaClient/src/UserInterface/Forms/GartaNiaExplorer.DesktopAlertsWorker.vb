@@ -346,10 +346,13 @@ Namespace UserInterface.Forms
                     ' read, and the previous value is restored afterwards. This keeps a periodic
                     ' background read from raising the web-server-offline event.
                     DirectCast(Fundamentals.Model.Settings.SharedProvider, Fundamentals.Model.Providers.WebService.Provider).WebServerOfflineEventAllowed = False
-                    ' The setting is in minutes and the worker works in seconds, e.g. a setting of
-                    ' 2 gives 120 s, which DoWork turns into Thread.Sleep(120000).
-                    timeout_s = Fundamentals.Model.Setting.Values.GetSettingAlertSystem_ShowDesktopAlertsSleep * 60
-                    DirectCast(Fundamentals.Model.Settings.SharedProvider, Fundamentals.Model.Providers.WebService.Provider).WebServerOfflineEventAllowed = tmpWebServerOfflineEventAllowed
+                    Try
+                        ' The setting is in minutes and the worker works in seconds, e.g. a setting of
+                        ' 2 gives 120 s, which DoWork turns into Thread.Sleep(120000).
+                        timeout_s = Fundamentals.Model.Setting.Values.GetSettingAlertSystem_ShowDesktopAlertsSleep * 60
+                    Finally
+                        DirectCast(Fundamentals.Model.Settings.SharedProvider, Fundamentals.Model.Providers.WebService.Provider).WebServerOfflineEventAllowed = tmpWebServerOfflineEventAllowed
+                    End Try
                 End If
 
                 Return timeout_s
@@ -434,12 +437,15 @@ Namespace UserInterface.Forms
                 ' MyApplication.Provider. This keeps the background count from raising offline
                 ' events while leaving the shared provider's flag as it was.
                 Dim alertProvider As Fundamentals.Model.Providers.WebService.Provider = MyApplication.Provider.Clone()
-                alertProvider.WebServerOfflineEventAllowed = False
-                count = Fundamentals.Model.Alert.Alert.GetActiveDesktopAlertsCount(alertProvider)
-                If alertProvider IsNot Nothing Then
-                    alertProvider.Dispose()
-                End If
-                alertProvider = Nothing
+                Try
+                    alertProvider.WebServerOfflineEventAllowed = False
+                    count = Fundamentals.Model.Alert.Alert.GetActiveDesktopAlertsCount(alertProvider)
+                Finally
+                    If alertProvider IsNot Nothing Then
+                        alertProvider.Dispose()
+                    End If
+                    alertProvider = Nothing
+                End Try
             Catch ex As Exception
                 ' On any failure the count is 0, so DoWork skips ShowDesktopAlerts for this
                 ' period.
