@@ -462,7 +462,10 @@ Partial Public Class GartaNiaExplorer
         ' The width of one "a" in the form's font is the test for a large font. A width of 15
         ' pixels or more sets IsBigFontUsed. A smaller width leaves IsBigFontUsed as it is and
         ' never clears it.
-        Dim textSize As Size = TextRenderer.MeasureText(Me.CreateGraphics(), "a", Me.Font)
+        Dim textSize As Size
+        Using g As System.Drawing.Graphics = Me.CreateGraphics()
+            textSize = TextRenderer.MeasureText(g, "a", Me.Font)
+        End Using
         If textSize.Width >= 15 Then
             IsBigFontUsed = True
         End If
