@@ -410,7 +410,10 @@ Namespace UserInterface.Forms
 
             Common.MyApplication.MainRibbon = MainRibbon
 
-            Dim Size As Size = System.Windows.Forms.TextRenderer.MeasureText(Me.CreateGraphics(), "a", Me.Font)
+            Dim Size As Size
+            Using MeasureGraphics As System.Drawing.Graphics = Me.CreateGraphics()
+                Size = System.Windows.Forms.TextRenderer.MeasureText(MeasureGraphics, "a", Me.Font)
+            End Using
 
             ' One character "a" measuring 15 pixels or wider in the form font is the threshold for
             ' treating the UI as using an enlarged font.
@@ -680,7 +683,7 @@ Namespace UserInterface.Forms
         Private Sub MakeEqualWidthForCheckinAndCheckoutButtons()
             ' A 1x1 bitmap gives a Graphics object for measuring that does not depend on the
             ' form's window.
-            Using G As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(New Bitmap(1, 1))
+            Using MeasureBitmap As New Bitmap(1, 1), G As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(MeasureBitmap)
                 Dim Size1 As Size = System.Drawing.Size.Round(G.MeasureString(CheckInButtonItem.Text, OrganizationMainActionsBar.Font))
                 Dim Size2 As Size = System.Drawing.Size.Round(G.MeasureString(CheckOutButtonItem.Text, OrganizationMainActionsBar.Font))
 
