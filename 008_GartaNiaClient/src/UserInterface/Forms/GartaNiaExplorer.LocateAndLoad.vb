@@ -171,7 +171,7 @@ Namespace UserInterface.Forms
                     If nodeType = NodeType.Document Then
                         LocateMediaItem(id, NodeType.Document, False)
                     End If
-                ElseIf nodeType = NodeType.Document AndAlso OUTreeExplorer IsNot Nothing Then
+                ElseIf (nodeType = NodeType.Document OrElse nodeType = NodeType.DailyMailDocument OrElse Not dependWithType) AndAlso OUTreeExplorer IsNot Nothing Then
                     OUTreeExplorer.Focus()
 
                     Select Case nodeType
