@@ -82,7 +82,10 @@ Partial Public Class GartaNiaExplorer
 
 
     Private Sub ParentFileControl_ShowAllDocumentsChanged() Handles ParentFileControl.ShowAllDocumentsChanged
-        ' This requires OUTreeExplorer to exist, which the first search ensures.
+        ' This requires OUTreeExplorer to exist, which a search with a non-empty OU tree ensures.
+        If OUTreeExplorer Is Nothing Then
+            Return
+        End If
         OUTreeExplorer.ShowAllDocumentsInCase = ParentFileControl.ShowAllDocuments
         OUTreeExplorer.RefreshGrid(True, True, FavouritesListFilter.All, False)
     End Sub
@@ -208,8 +211,9 @@ Partial Public Class GartaNiaExplorer
 
     Private Sub HDManagerButtonItem_Click() Handles AdministrationPanel.HDManagerButtonItemClick
         HidePreviewForm()
-        Dim managerForm As HDManagerForm = New HDManagerForm
-        managerForm.ShowDialog()
+        Using managerForm As HDManagerForm = New HDManagerForm
+            managerForm.ShowDialog()
+        End Using
     End Sub
 
     Private Sub OpenForm(FormToOpen As Form)
@@ -367,7 +371,9 @@ Partial Public Class GartaNiaExplorer
         documentHost.GUID = controlName
         documentHost.Text = controlLabel & ApplicationNames.GetFormTitleApplicationName
         documentHost.InnerControl = innerControl
-        Return documentHost.ShowDialog(ownerForm)
+        Dim result As DialogResult = documentHost.ShowDialog(ownerForm)
+        documentHost.Dispose()
+        Return result
 
     End Function
 
@@ -390,7 +396,9 @@ Partial Public Class GartaNiaExplorer
             documentHost.GUID = controlName
             documentHost.Text = controlLabel & ApplicationNames.GetFormTitleApplicationName
             documentHost.InnerControl = innerControl
-            Return documentHost.ShowDialog(ownerForm)
+            Dim result As DialogResult = documentHost.ShowDialog(ownerForm)
+            documentHost.Dispose()
+            Return result
 
         Catch ex As Exception
             ex.ToString()
