@@ -296,9 +296,9 @@ Partial Public Class GartaNiaExplorer
     ''' </summary>
     Public Function GetSelectedNodeForDebug() As NodeBase
 
-        If IsOUExplorerSelected() Then
+        If IsOUExplorerSelected() AndAlso OUItem IsNot Nothing Then
             Return OUItem.ToNodeBase
-        ElseIf IsDailyMailExplorerSelected() Then
+        ElseIf IsDailyMailExplorerSelected() AndAlso OUItem IsNot Nothing Then
             Return OUItem.ToNodeBase
         ElseIf IsHierarchyItemExplorerSelected AndAlso OUItem IsNot Nothing Then
             Return OUItem.ToNodeBase
