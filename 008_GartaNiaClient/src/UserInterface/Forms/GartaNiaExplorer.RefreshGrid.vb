@@ -399,11 +399,11 @@ Namespace UserInterface.Forms
 
             ElseIf Me._ListSearchResults IsNot Nothing AndAlso Me._ListSearchResults.Visible Then
 
-                ' In this branch only NodeType.Document items are taken.
+                ' In this branch NodeType.Document and NodeType.DocumentLight items are taken.
                 For Each grdDataRow As DataGridViewRow In Me._ListSearchResults.OUTreeExplorerDataGridView.SelectedRows
 
                     Dim item As OUItem = Me._ListSearchResults.GetOuItemByRowIndex(grdDataRow.Index)
-                    If item.Type = NodeType.Document Then
+                    If item.Type = NodeType.Document OrElse item.Type = NodeType.DocumentLight Then
                         selectedDocuments.Add(item)
                     End If
                 Next
