@@ -121,12 +121,12 @@ Partial Public Class GartaNiaExplorer
         'Return if form is being closed or Organization Tree is empty
         If Me.IsBeingClosed OrElse OUTree.Nodes.Count = 0 Then Return
 
-        ' With no selection, the first root node and its first child are expanded. This assumes
-        ' the first root node has at least one child.
+        ' With no selection, the first root node and its first child are expanded. The child is
+        ' expanded only when the first root node has one.
         If OUTree.SelectedNode Is Nothing Then
             OUTree.SelectedNode = OUTree.Nodes(0)
             OUTree.Nodes(0).Expand()
-            OUTree.Nodes(0).Nodes(0).Expand()
+            If OUTree.Nodes(0).Nodes.Count > 0 Then OUTree.Nodes(0).Nodes(0).Expand()
         End If
 
         ' The grid is refreshed only when coming from another tab. With no last used tab it is not
@@ -316,7 +316,7 @@ Partial Public Class GartaNiaExplorer
         AndAlso MyApplication.DocumentMultipleBaseHostWithoutCreateNew IsNot Nothing _
         AndAlso MyApplication.DocumentMultipleBaseHostWithoutCreateNew.Visible _
         AndAlso actionBase.Sender Is Nothing Then
-            actionBase.Sender = MyApplication.DocumentMultipleBaseHost.FindDocumentExplorerOfSelectedPropertyHandler()
+            actionBase.Sender = MyApplication.DocumentMultipleBaseHostWithoutCreateNew.FindDocumentExplorerOfSelectedPropertyHandler()
         End If
 
         Dim action As New Client.ActionModel.Action(actionBase)
