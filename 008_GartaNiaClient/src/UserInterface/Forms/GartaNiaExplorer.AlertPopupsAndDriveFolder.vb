@@ -30,10 +30,13 @@ Partial Public Class GartaNiaExplorer
             DesktopAlerts.Clear()
             'Load alerts
             Dim provider = Common.MyApplication.Provider.Clone()
-            Dim active_alerts As Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.Alert.Alert) =
-                Fundamentals.Model.Alert.Alert.LoadActiveDesktop(provider)
-            provider?.Dispose()
-            provider = Nothing
+            Dim active_alerts As Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.Alert.Alert) = Nothing
+            Try
+                active_alerts = Fundamentals.Model.Alert.Alert.LoadActiveDesktop(provider)
+            Finally
+                provider?.Dispose()
+                provider = Nothing
+            End Try
 
             If (active_alerts IsNot Nothing) Then
                 For Each alert As Global.GartaNia.Fundamentals.Model.Alert.Alert In active_alerts
@@ -124,14 +127,20 @@ Partial Public Class GartaNiaExplorer
             ' single item is marked by its own id.
             If (alert.IsAlertGroupItem) Then
                 Dim group_provider = Common.MyApplication.Provider.Clone()
-                Fundamentals.Model.Alert.Alert.MarkDesktopAlertGroupAsViewed(group_provider, Common.MyApplication.Provider.UserId, alert.GetEventType())
-                group_provider?.Dispose()
-                group_provider = Nothing
+                Try
+                    Fundamentals.Model.Alert.Alert.MarkDesktopAlertGroupAsViewed(group_provider, Common.MyApplication.Provider.UserId, alert.GetEventType())
+                Finally
+                    group_provider?.Dispose()
+                    group_provider = Nothing
+                End Try
             Else
                 Dim provider = Common.MyApplication.Provider.Clone()
-                Fundamentals.Model.Alert.Alert.MarkDesktopAlertAsViewed(provider, alert.AlertDesktopItemId)
-                provider?.Dispose()
-                provider = Nothing
+                Try
+                    Fundamentals.Model.Alert.Alert.MarkDesktopAlertAsViewed(provider, alert.AlertDesktopItemId)
+                Finally
+                    provider?.Dispose()
+                    provider = Nothing
+                End Try
             End If
         Catch ex As Exception
             Try
