@@ -110,6 +110,7 @@ Namespace UserInterface.Forms
                 Select Case OUItem.Type
                     Case Enums.NodeType.OU
                         ResultingJob = Enums.Job.OUAction
+                        ResultingAction = New OUAction()
                     Case Enums.NodeType.OUFolder
                         ResultingJob = Enums.Job.OUFolderAction
                         ResultingAction = New OUFolderAction()
@@ -154,8 +155,8 @@ Namespace UserInterface.Forms
                 If ResultingAction IsNot Nothing Then
                     ResultingAction = GetActionBaseFromTreeNode(ResultingAction)
                     ResultingAction.UserDefinedTag = "LogAction"
-                    ResumeLayout()
                 End If
+                ResumeLayout()
 
             ElseIf StartUpPage IsNot Nothing AndAlso StartUpPage.MostRecentlyUsedDocument IsNot Nothing AndAlso StartUpPage.MostRecentlyUsedDocument.IsActive Then
                 ' The most-recently-used lists only act when at least one row is selected. With no
