@@ -269,8 +269,8 @@ Partial Public Class GartaNiaExplorer
                         Else
                             actionHolder.Job = Job.DocumentPublishVersion
                         End If
-                        CType(actionHolder, ActionModel.DocumentVersion).DocumentIsLocked = OUItem.Locked
-                        CType(actionHolder, ActionModel.DocumentVersion).ParentFileIsLocked = OUItem.ParentFileIsLocked
+                        CType(actionHolder, ActionModel.DocumentVersion).DocumentIsLocked = item.Locked
+                        CType(actionHolder, ActionModel.DocumentVersion).ParentFileIsLocked = item.ParentFileIsLocked
                         Dim action As ActionModel.Action = New ActionModel.Action(actionHolder)
                         action.Execute()
                     End If
@@ -341,6 +341,7 @@ Partial Public Class GartaNiaExplorer
                     Common.MyApplication.DocumentMultipleBaseHost.FindAndRefreshDocumentsExplorerByDocumentId(document.Id)
                 End If
             End If
+            checkInForm.Dispose()
         End If
 
     End Sub
