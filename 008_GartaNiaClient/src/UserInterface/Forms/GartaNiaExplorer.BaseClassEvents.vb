@@ -207,7 +207,7 @@ Namespace UserInterface.Forms
         ' This type test also acts as the null check, because TypeOf returns False when
         ' StartUpPage is Nothing.
         If TypeOf (StartUpPage) Is StartUpPage Then
-            If Me.ActiveControl Is StartUpPage OrElse StartUpPage.MostRecentlyUsedDocument.IsActive Then
+            If StartUpPage.MostRecentlyUsedDocument IsNot Nothing AndAlso (Me.ActiveControl Is StartUpPage OrElse StartUpPage.MostRecentlyUsedDocument.IsActive) Then
                 StartUpPage.MostRecentlyUsedDocument.SelectItem(document.Id, NodeType.Document)
                 CheckRibbonButtons(StartUpPage.MostRecentlyUsedDocument, StartUpPage.MostRecentlyUsedDocument.SelectedOuItem, Nothing, False)
             End If
@@ -394,7 +394,7 @@ Namespace UserInterface.Forms
             ' recorded a parent node, which only the organisation and journal branches do.
             If parentNode IsNot Nothing AndAlso sourceTree IsNot Nothing AndAlso sourceTree.Focused Then
                 Watchers.GartaniaTreeNodeWatcher.Instance.RefreshChildren(parentNode.Id, parentNode.NodeType, sourceTree, True, NodeKind.Normal, True, 0, NodeType.None, -1L, True)
-                Watchers.GartaniaTreeNodeWatcher.Instance.UpdateNode(OUTree, parentNode, True)
+                Watchers.GartaniaTreeNodeWatcher.Instance.UpdateNode(sourceTree, parentNode, True)
 
             End If
         End If
