@@ -301,7 +301,7 @@ Namespace UserInterface.Forms
 
 					If Fundamentals.Model.Document.IsDocumentRegistration(document.DocumentType) Then
 						'Document is registration - check if user can view document info (as a registration)
-						If Not documentPermissions.HasPermission(Fundamentals.Enums.Function.ViewDocumentInfo) Then Exit Sub
+						If If(agendaItemPermissionsNeeded, Not ActionModel.DocumentAction.CanShowAgendaItem(document.GetDocument), Not documentPermissions.HasPermission(Fundamentals.Enums.Function.ViewDocumentInfo)) Then Exit Sub
 						PropertiesButtonPerformAction(False)
 						Exit Sub
 					End If
@@ -346,7 +346,7 @@ Namespace UserInterface.Forms
 			   Fundamentals.Model.Setting.SettingDropDownItemNew.GartaNia_ucOUItems_OpenDocumentReadOnly
 					If Fundamentals.Model.Document.IsDocumentRegistration(document.DocumentType) Then
 						'Document is registration - check if user can view document info (as a registration)
-						If Not documentPermissions.HasPermission(Fundamentals.Enums.Function.ViewDocumentInfo) Then Exit Sub
+						If If(agendaItemPermissionsNeeded, Not ActionModel.DocumentAction.CanShowAgendaItem(document.GetDocument), Not documentPermissions.HasPermission(Fundamentals.Enums.Function.ViewDocumentInfo)) Then Exit Sub
 						PropertiesButtonPerformAction(False)
 					Else
 						Dim canSeeCurrentVersion As Boolean
@@ -428,7 +428,7 @@ Namespace UserInterface.Forms
 				Case Fundamentals.Model.Setting.SettingDropDownItemNew.GartaNia_ucOUItems_EditDocument
 					If Fundamentals.Model.Document.IsDocumentRegistration(document.DocumentType) Then
 						'Document is registration - check if user can view document info (as a registration)
-						If Not documentPermissions.HasPermission(Fundamentals.Enums.Function.ViewDocumentInfo) Then Exit Sub
+						If If(agendaItemPermissionsNeeded, Not ActionModel.DocumentAction.CanShowAgendaItem(document.GetDocument), Not documentPermissions.HasPermission(Fundamentals.Enums.Function.ViewDocumentInfo)) Then Exit Sub
 						PropertiesButtonPerformAction(False)
 					Else
 						Dim canSeeCurrentVersion As Boolean
