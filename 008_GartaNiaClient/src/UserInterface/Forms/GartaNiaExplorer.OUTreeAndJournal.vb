@@ -436,7 +436,7 @@ Partial Public Class GartaNiaExplorer
         If node Is Nothing Then node = JournalTree.SelectedNode
 
         If Not node Is Nothing Then
-            Select Case CType(JournalTree.SelectedNode.Tag, Nodes.NodeBase).NodeType
+            Select Case CType(node.Tag, Nodes.NodeBase).NodeType
                 Case NodeType.JournalTree
                     Me.JournalCreateButtonItem.Enabled = GeneralPermission.HasPermission([Function].JournalItem_Create)
 
@@ -520,9 +520,9 @@ Partial Public Class GartaNiaExplorer
         oAction.Tree = Me.JournalTree
         oAction.Explorer = Me.JournalTreeExplorer
 
-        ' The parent is read before the action because the deleted node leaves the tree. A
-        ' selected node must exist even when the grid item is being deleted.
-        selectedNodePostDelete = Me.JournalTree.SelectedNode.Parent
+        ' The parent is read before the action because the deleted node leaves the tree. It
+        ' stays Nothing when no node is selected.
+        If Not Me.JournalTree.SelectedNode Is Nothing Then selectedNodePostDelete = Me.JournalTree.SelectedNode.Parent
 
         If Not Me.JournalTreeExplorer Is Nothing AndAlso Me.JournalTreeExplorer.HierarchyItemDataGridView.Focused AndAlso Not Me.JournalListItem Is Nothing Then
             oAction.Id = Me.JournalListItem.Id
