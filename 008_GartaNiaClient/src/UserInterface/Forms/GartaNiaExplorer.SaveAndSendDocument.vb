@@ -24,6 +24,7 @@ Namespace UserInterface.Forms
             Dim documentId As Int32
             Dim job As Enums.Job
             Dim actionToExecute As ActionModel.ActionBase
+            Dim isOUItemDocument As Boolean = False
 
             'Documents can also be selected in the related projects tree of the contact group explorer
             Dim isRelatedProjectsTreeVisible As Boolean = False
@@ -31,8 +32,8 @@ Namespace UserInterface.Forms
             ' The related projects tree is checked on its own because its selection is not covered
             ' by the explorer checks below.
             If ContactGroupExplorer IsNot Nothing AndAlso ContactGroupExplorer.RelatedProjectsTreeExplorer IsNot Nothing AndAlso ContactGroupExplorer.RelatedProjectsTreeExplorer.Visible Then
-                isRelatedProjectsTreeVisible = True
                 relatedProjectsOUItems = GetSelectedOUItems()
+                isRelatedProjectsTreeVisible = relatedProjectsOUItems IsNot Nothing AndAlso relatedProjectsOUItems.Count > 0
             End If
 
             If IsOUExplorerSelected() = True OrElse IsDailyMailExplorerSelected() = True OrElse (isRelatedProjectsTreeVisible AndAlso relatedProjectsOUItems IsNot Nothing AndAlso relatedProjectsOUItems.Count > 0) Then
@@ -118,6 +119,7 @@ Namespace UserInterface.Forms
                     documentId = relatedProjectsOUItems(0).Id
                 Else
                     documentId = OUItem.Id
+                    isOUItemDocument = True
                 End If
 
             ElseIf Me.IsMediaExplorerSelected Then
@@ -163,6 +165,10 @@ Namespace UserInterface.Forms
                             job = Enums.Job.Save_Documents_To_PDF_Contact_Desc_NoTOC
                         Case Enums.Job.Save_Document_To_File_Desc__Advanced
                             job = Enums.Job.Save_Document_To_File_Desc__Advanced__Picture
+                        Case Enums.Job.Save_Document_To_PDF_Contact_Desc
+                            job = Enums.Job.Save_Documents_To_PDF_Contact_Desc
+                        Case Enums.Job.Send_Document_To_Email_Desc_Advanced
+                            job = Enums.Job.Send_Documents_To_Email_Desc_Advanced
                     End Select
                 Else
                     job = documentJob
@@ -250,6 +256,7 @@ Namespace UserInterface.Forms
                 End If
                 documentJob = job
                 documentId = OUItem.Id
+                isOUItemDocument = True
 
             ElseIf (_ListSearchResults IsNot Nothing AndAlso _ListSearchResults.GridIsFocused) And OUItem IsNot Nothing Then
                 'Document can be fount in the Search Results Explorer
@@ -259,6 +266,7 @@ Namespace UserInterface.Forms
 
                 ' Search results never switch to a plural job; the requested job is used as given.
                 documentId = OUItem.Id
+                isOUItemDocument = True
 
             ElseIf StartUpPage IsNot Nothing AndAlso StartUpPage.MostRecentlyUsedDocument IsNot Nothing AndAlso StartUpPage.MostRecentlyUsedDocument.IsActive = True AndAlso
                 StartUpPage.MostRecentlyUsedDocument.SelectedDocument IsNot Nothing Then
@@ -289,7 +297,7 @@ Namespace UserInterface.Forms
                                 Exit For
                         End Select
                     Next
-                Else
+                ElseIf isOUItemDocument Then
                     Select Case OUItem.Type
                         Case Enums.NodeType.Document, Enums.NodeType.DocumentShortCut
                             ' OK
@@ -595,6 +603,7 @@ Namespace UserInterface.Forms
             ' ShowDialog blocks this window until the box is closed, unlike the log forms, which
             ' open with Show.
             aboutBoxForm.ShowDialog()
+            aboutBoxForm.Dispose()
         End Sub
 
         Private Sub LogButtonItem_Click() Handles AdministrationPanel.LogButtonItemClick
@@ -631,18 +640,21 @@ Namespace UserInterface.Forms
             ' unusable until they close.
             Dim archivingForm As New Archiving.ArchivingManagerForm
             archivingForm.ShowDialog()
+            archivingForm.Dispose()
         End Sub
 
         Private Sub DatabaseConnectionButtonItemClick_Click() Handles AdministrationPanel.DatabaseConnectionButtonItemClick
             HidePreviewForm()
             Dim connectionManagerForm As New DatabaseConnection.DatabaseConnectionManagerForm
             connectionManagerForm.ShowDialog()
+            connectionManagerForm.Dispose()
         End Sub
 
         Private Sub CurrencyManagerButtonItemClick_Click() Handles AdministrationPanel.CurrencyManagerButtonItemClick
             HidePreviewForm()
             Dim currencyForm As New Currency.CurrencyManagerForm
             currencyForm.ShowDialog()
+            currencyForm.Dispose()
         End Sub
 
 
