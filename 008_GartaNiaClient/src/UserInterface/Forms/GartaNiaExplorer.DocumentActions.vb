@@ -68,8 +68,9 @@ Partial Public Class GartaNiaExplorer
         ' The preview form is hidden before the modal API manager opens.
         CommonFunctions.HidePreviewForm()
 
-        Dim apiManagerForm As New APIManager.APIManagerForm
-        apiManagerForm.ShowDialog()
+        Using apiManagerForm As New APIManager.APIManagerForm
+            apiManagerForm.ShowDialog()
+        End Using
 
     End Sub
 
