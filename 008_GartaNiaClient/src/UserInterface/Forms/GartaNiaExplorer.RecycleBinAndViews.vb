@@ -83,16 +83,17 @@ Partial Public Class GartaNiaExplorer
 			Gartania.CacheHelperFunctions.UserCache.UserInformationCache.Clear()
 		Catch
 		End Try
-		' The loop never ends, so a running worker is reused and repeated calls only clear the
-		' caches.
+		' The loop ends only when the form is disposed, so a running worker is reused and repeated
+		' calls only clear the caches.
 		If (UserBackgroundWorker Is Nothing OrElse Not UserBackgroundWorker.IsBusy) Then
 			UserBackgroundWorker = New BackgroundWorker
 			UserBackgroundWorker.WorkerReportsProgress = False
+			UserBackgroundWorker.WorkerSupportsCancellation = True
 			UserBackgroundWorker.RunWorkerAsync()
 		End If
 	End Sub
 	Private Sub User_DoWork(ByVal sender As Object, ByVal e As DoWorkEventArgs) Handles UserBackgroundWorker.DoWork
-		While True
+		While Not DirectCast(sender, BackgroundWorker).CancellationPending
 			' Caches are cleared only while the form is visible. A hidden form just keeps
 			' sleeping.
 			If MyBase.Visible Then
@@ -124,12 +125,13 @@ Partial Public Class GartaNiaExplorer
 		If (ContactBackgroundWorker Is Nothing OrElse Not ContactBackgroundWorker.IsBusy) Then
 			ContactBackgroundWorker = New BackgroundWorker
 			ContactBackgroundWorker.WorkerReportsProgress = False
+			ContactBackgroundWorker.WorkerSupportsCancellation = True
 			ContactBackgroundWorker.RunWorkerAsync()
 		End If
 	End Sub
 	Private Sub Contact_DoWork(ByVal sender As Object, ByVal e As DoWorkEventArgs) Handles ContactBackgroundWorker.DoWork
 
-		While True
+		While Not DirectCast(sender, BackgroundWorker).CancellationPending
 			If MyBase.Visible Then
 				Try
 
@@ -162,12 +164,13 @@ Partial Public Class GartaNiaExplorer
 		If (GeneralPermissionBackgroundWorker Is Nothing OrElse Not GeneralPermissionBackgroundWorker.IsBusy) Then
 			GeneralPermissionBackgroundWorker = New BackgroundWorker
 			GeneralPermissionBackgroundWorker.WorkerReportsProgress = False
+			GeneralPermissionBackgroundWorker.WorkerSupportsCancellation = True
 			GeneralPermissionBackgroundWorker.RunWorkerAsync()
 		End If
 	End Sub
 	Private Sub GeneralPermission_DoWork(ByVal sender As Object, ByVal e As DoWorkEventArgs) Handles GeneralPermissionBackgroundWorker.DoWork
 
-		While True
+		While Not DirectCast(sender, BackgroundWorker).CancellationPending
 			' Runs on every pass, whether the form is visible or not, so the running status is
 			' updated every 10 minutes.
 			MyApplication.UpdateRunningStatus()
@@ -186,6 +189,12 @@ Partial Public Class GartaNiaExplorer
 
 	End Sub
 
+
+	Private Sub GartaNiaExplorer_DisposedStopWorkers(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Disposed
+		UserBackgroundWorker?.CancelAsync()
+		ContactBackgroundWorker?.CancelAsync()
+		GeneralPermissionBackgroundWorker?.CancelAsync()
+	End Sub
 
 #Region "EmptyRecycleBinItem"
 
