@@ -450,61 +450,61 @@ Partial Public Class GartaNiaExplorer
                     ' does the tab take the button's visibility. This runs on every change of
                     ' visibility, showing as well as hiding.
                     Case SearchButtonItem.Name
-                        If MainRibbon.SelectedRibbonTabItem.Id = SearchTabItem.Id Then
+                        If MainRibbon.SelectedRibbonTabItem Is SearchTabItem Then
                             MainRibbon.SelectedRibbonTabItem = OrganisationTab
                         End If
                         SearchTabItem.Visible = SearchButtonItem.Visible
 
                     Case AddressBookButtonItem.Name
-                        If MainRibbon.SelectedRibbonTabItem.Id = AddressBookRibbonTabItem.Id Then
+                        If MainRibbon.SelectedRibbonTabItem Is AddressBookRibbonTabItem Then
                             MainRibbon.SelectedRibbonTabItem = OrganisationTab
                         End If
                         AddressBookRibbonTabItem.Visible = AddressBookButtonItem.Visible
 
                     Case JournalButtonItem.Name
-                        If MainRibbon.SelectedRibbonTabItem.Id = JournalRibbonTabItem.Id Then
+                        If MainRibbon.SelectedRibbonTabItem Is JournalRibbonTabItem Then
                             MainRibbon.SelectedRibbonTabItem = OrganisationTab
                         End If
                         JournalRibbonTabItem.Visible = JournalButtonItem.Visible
 
                     Case TaskButtonItem.Name
-                        If MainRibbon.SelectedRibbonTabItem.Id = TaskTabItem.Id Then
+                        If MainRibbon.SelectedRibbonTabItem Is TaskTabItem Then
                             MainRibbon.SelectedRibbonTabItem = OrganisationTab
                         End If
                         TaskTabItem.Visible = TaskButtonItem.Visible
 
                     Case MailListButtonItem.Name
-                        If MainRibbon.SelectedRibbonTabItem.Id = MailListRibbonTabItem.Id Then
+                        If MainRibbon.SelectedRibbonTabItem Is MailListRibbonTabItem Then
                             MainRibbon.SelectedRibbonTabItem = OrganisationTab
                         End If
                         MailListRibbonTabItem.Visible = MailListButtonItem.Visible
 
                     Case EPButtonItem.Name
-                        If MainRibbon.SelectedRibbonTabItem.Id = EPRibbonTabItem.Id Then
+                        If MainRibbon.SelectedRibbonTabItem Is EPRibbonTabItem Then
                             MainRibbon.SelectedRibbonTabItem = OrganisationTab
                         End If
                         EPRibbonTabItem.Visible = EPButtonItem.Visible
 
                     Case AgendaButtonItem.Name
-                        If MainRibbon.SelectedRibbonTabItem.Id = AgendaRibbonTabItem.Id Then
+                        If MainRibbon.SelectedRibbonTabItem Is AgendaRibbonTabItem Then
                             MainRibbon.SelectedRibbonTabItem = OrganisationTab
                         End If
                         AgendaRibbonTabItem.Visible = AgendaButtonItem.Visible
 
                     Case SigningButtonItem.Name
-                        If MainRibbon.SelectedRibbonTabItem.Id = SigningRibbonTabItem.Id Then
+                        If MainRibbon.SelectedRibbonTabItem Is SigningRibbonTabItem Then
                             MainRibbon.SelectedRibbonTabItem = OrganisationTab
                         End If
                         SigningRibbonTabItem.Visible = SigningButtonItem.Visible
 
                     Case OneDriveButtonItem.Name
-                        If MainRibbon.SelectedRibbonTabItem.Id = OneDriveRibbonTabItem.Id Then
+                        If MainRibbon.SelectedRibbonTabItem Is OneDriveRibbonTabItem Then
                             MainRibbon.SelectedRibbonTabItem = OrganisationTab
                         End If
                         OneDriveRibbonTabItem.Visible = OneDriveButtonItem.Visible
 
                     Case DigitalPostButtonItem.Name
-                        If MainRibbon.SelectedRibbonTabItem.Id = DigitalPostRibbonTabItem.Id Then
+                        If MainRibbon.SelectedRibbonTabItem Is DigitalPostRibbonTabItem Then
                             MainRibbon.SelectedRibbonTabItem = OrganisationTab
                         End If
                         DigitalPostRibbonTabItem.Visible = DigitalPostButtonItem.Visible
@@ -640,8 +640,9 @@ Partial Public Class GartaNiaExplorer
         ' only after it closes.
         HidePreviewForm()
 
-        Dim webhooksManagerForm As New WebhooksManagerForm()
-        webhooksManagerForm.ShowDialog()
+        Using webhooksManagerForm As New WebhooksManagerForm()
+            webhooksManagerForm.ShowDialog()
+        End Using
     End Sub
 
 #End Region
