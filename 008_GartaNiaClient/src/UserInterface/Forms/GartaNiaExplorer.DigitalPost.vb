@@ -117,7 +117,7 @@ Namespace UserInterface.Forms
                             ' Only an alert whose ShowTime has already passed is reactivated and
                             ' shown again. An alert snoozed to a later time still gets the new
                             ' file list but stays snoozed until then.
-                            If GartaniaDriveAlertAlert.ShowTime < Date.Now() Then
+                            If GartaniaDriveAlertAlert.ShowTime < Date.Now.ToUniversalTime() Then
                                 GartaniaDriveAlertAlert.ReactivateAlert = True
                                 GartaniaDriveAlertAlert.ShowTime = Date.Now.ToUniversalTime()
                                 ' The two-day expiry is renewed only when the alert is
@@ -287,6 +287,8 @@ Namespace UserInterface.Forms
                 Dim MyShipmentForm As New GartaNia.Client.UserInterface.DigitalPost.ShipmentForm(GartaNia.Client.UserInterface.DigitalPost.ShipmentForm.ActionType.Edit, NewShipment)
                 AddHandler MyShipmentForm.FormClosed, AddressOf Shipment_RefreshItem
                 MyShipmentForm.ShowDialog(MyApplication.ExplorerManager.GetGartaniaExplorerForm)
+            Else
+                RunningProcess.HideProgress()
             End If
         End Sub
 
@@ -297,6 +299,7 @@ Namespace UserInterface.Forms
             ' entry. For any status other than FinishedProcessingDocuments the command does
             ' nothing.
             Shp = Shipment.LoadById(CType(MyApplication.Provider, Provider), Shp.Id)
+            If Shp Is Nothing Then Exit Sub
 
             If Shp.Status = Shipment.StatusEnum.FinishedProcessingDocuments Then
                 Dim MyShipmentForm As New ShipmentForm(ShipmentForm.ActionType.Edit, Shp)
@@ -309,6 +312,7 @@ Namespace UserInterface.Forms
             Dim Shp = DigitalPostExplorer.SelectedShipment
             If Shp Is Nothing Then Exit Sub
             Shp = Shipment.LoadById(CType(MyApplication.Provider, Provider), Shp.Id)
+            If Shp Is Nothing Then Exit Sub
             ' Only an in-progress shipment can be canceled, and only after the user confirms. Save
             ' returns the Id, which is written back before the item is refreshed.
             If Shp.Status = Shipment.StatusEnum.InProgress Then
@@ -325,6 +329,7 @@ Namespace UserInterface.Forms
             Dim Shp = DigitalPostExplorer.SelectedShipment
             If Shp Is Nothing Then Exit Sub
             Shp = Shipment.LoadById(CType(MyApplication.Provider, Provider), Shp.Id)
+            If Shp Is Nothing Then Exit Sub
             ' Only a shipment that finished with errors can be marked manually finished.
             If Shp.Status = Shipment.StatusEnum.FinishedWithErrors Then
                 If Common.MyApplication.MsgBoxCustom(Label.GetLabel("@General_ShipmentWErrorsConfirmAsCompleted"), "GartaNia", Label.GetLabel("@general_complete"), Label.GetLabel("@general_cancel"), "") = DialogResult.Yes Then
