@@ -216,7 +216,7 @@ Namespace UserInterface.Forms
 
     Private Sub TaskListTree_NodeSelectionChange(sender As Object, e As EventArgs) Handles TaskListTree.SelectionChanged
       'Taskrelated buttons
-      If TaskListTree.SelectedNode Is Nothing AndAlso TaskList IsNot Nothing Then
+      If TaskListTree.SelectedNode IsNot Nothing AndAlso TaskList IsNot Nothing Then
         TaskList_GridSelectionChanged(Nothing, TaskListTree.SelectedNode)
       End If
     End Sub
@@ -460,13 +460,14 @@ Namespace UserInterface.Forms
           RefreshButtonItem.RaiseClick()
         Else
           HidePreviewForm()
-          Dim publishForm As New UserInterface.Forms.ExternalPublish.ExternalPublish(site)
+          Using publishForm As New UserInterface.Forms.ExternalPublish.ExternalPublish(site)
 
           ' Publishing needs both an OK result and a chosen target node.
           If publishForm.ShowDialog() = Windows.Forms.DialogResult.OK AndAlso publishForm.SelectedNode IsNot Nothing Then
             ExternalPublish.ExternalPublishHelper.Publish(selectedOUItems, site, publishForm.SelectedNode)
             RefreshButtonItem.RaiseClick()
           End If
+          End Using
         End If
       End If
     End Sub
