@@ -502,14 +502,16 @@ Partial Public Class GartaNiaExplorer
 
   Private Sub ActiveUsersButtonItem_Click() Handles AdministrationPanel.ActiveUsersButtonItemClick
     CommonFunctions.HidePreviewForm()
-    Dim unlockForm As New ActiveUsersForm()
-    unlockForm.ShowDialog()
+    Using unlockForm As New ActiveUsersForm()
+      unlockForm.ShowDialog()
+    End Using
   End Sub
 
   Private Sub ActiveMobileUsersButtonItem_Click() Handles AdministrationPanel.ActiveMobileUsersButtonItemClick
     CommonFunctions.HidePreviewForm()
-    Dim unlockForm As New ActiveMobileUsers()
-    unlockForm.ShowDialog()
+    Using unlockForm As New ActiveMobileUsers()
+      unlockForm.ShowDialog()
+    End Using
   End Sub
 #End Region
 
@@ -689,8 +691,9 @@ Partial Public Class GartaNiaExplorer
 #Region "ExplorerViewButtonItem Click Event"
   Private Sub ExplorerViewButtonItem_Click() Handles AdministrationPanel.ExplorerViewButtonItemClick
     CommonFunctions.HidePreviewForm()
-    Dim explorerViewForm As New ExplorerViewForm()
-    explorerViewForm.ShowDialog()
+    Using explorerViewForm As New ExplorerViewForm()
+      explorerViewForm.ShowDialog()
+    End Using
   End Sub
 #End Region
 
