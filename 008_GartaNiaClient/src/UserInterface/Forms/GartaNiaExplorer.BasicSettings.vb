@@ -43,7 +43,7 @@ Partial Public Class GartaNiaExplorer
             explorerViewRelation = selectedNode.GetRelationForUserAndNode(MyApplication.Provider, MyApplication.Provider.CurrentUser.UserId, selectedNode.Id, CType(selectedNode.NodeType, Fundamentals.Enums.NodeType))
         End If
 
-        If explorerView IsNot Nothing Then
+        If explorerView IsNot Nothing AndAlso selectedNode IsNot Nothing Then
             If explorerViewRelation IsNot Nothing Then
                 explorerViewRelation.ExplorerViewId = explorerView.ExplorerViewId
             Else
@@ -524,12 +524,12 @@ Partial Public Class GartaNiaExplorer
     ' thread that does. It calls Control.InvokeRequired, and if it returns true then it is accessing the control from a thread that 
     ' is not the UI thread. If it returns false, the current thread is the UI thread and it is safe to access the control.
     Private Sub ShowServerFeatureAd()
-        If Me.ActiveControl.InvokeRequired Then
+        If Me.InvokeRequired Then
             ' Calls ShowServerFeatureAd() on the UI thread.
             Dim d As New ShowServerFeatureAdCallback(AddressOf ShowServerFeatureAd)
             ' Invoke waits until the UI thread has run this method again. On that pass
             ' InvokeRequired is False, so the else branch touches the panel only on the UI thread.
-            Me.ActiveControl.Invoke(d, New Object() {})
+            Me.Invoke(d, New Object() {})
         Else
             If Not DocumentAreaTableLayoutPanel.Controls.Contains(ServerFeatureAdControl) Then
                 Try
