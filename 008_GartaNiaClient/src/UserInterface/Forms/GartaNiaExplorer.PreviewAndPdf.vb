@@ -381,6 +381,12 @@ Partial Public Class GartaNiaExplorer
     Private Sub ShowHideViewBarPictureBox_MouseLeave(sender As Object, e As EventArgs) Handles ShowHideViewBarPictureBox.MouseLeave
         If SuperToolTip IsNot Nothing Then
             SuperToolTip.HideTooltip()
+            SuperToolTip.SetSuperTooltip(CType(sender, PictureBox), Nothing)
+            Dim tooltipFont As System.Drawing.Font = SuperToolTip.DefaultFont
+            SuperToolTip.Dispose()
+            If tooltipFont IsNot Nothing Then
+                tooltipFont.Dispose()
+            End If
             SuperToolTip = Nothing
         End If
     End Sub
