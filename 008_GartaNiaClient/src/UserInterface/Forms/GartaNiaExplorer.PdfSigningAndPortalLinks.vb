@@ -187,7 +187,7 @@ Namespace UserInterface.Forms
                 Dim calculatedSpacingValue As Double = (availableWidth - sumWidthsVisibleItems) / (visibleItemsCount - 1)
                 ' The applied spacing is the rounded-up gap minus 4 in total: 2 here and 2 more
                 ' when it is assigned. A computed 25 becomes an ItemSpacing of 21.
-                Dim spacingValue As Integer = Math.Ceiling(calculatedSpacingValue) - 2
+                Dim spacingValue As Integer = Math.Ceiling(Math.Min(calculatedSpacingValue, maxSpacing)) - 2
 
                 If calculatedSpacingValue <= maxSpacing Then
                     OrganizationMainActionsBar.ItemSpacing = spacingValue - 2
