@@ -31,7 +31,7 @@ Partial Public Class GartaNiaExplorer
 #Region "Favourites View"
 
     Public Sub CheckFavFiewFilterVisibility()
-        FavViewMenuItem.Visible = False
+        If FavViewMenuItem IsNot Nothing Then FavViewMenuItem.Visible = False
 
         Dim selectedNodeBase As NodeBase = GetSelectedNode()
 
@@ -47,7 +47,7 @@ Partial Public Class GartaNiaExplorer
 
         ' The bar is redrawn so that a change in visibility takes effect in the layout straight
         ' away.
-        FavViewMenuItem.Refresh()
+        If FavViewMenuItem IsNot Nothing Then FavViewMenuItem.Refresh()
         ViewBar.Update()
         ViewBar.Refresh()
     End Sub
