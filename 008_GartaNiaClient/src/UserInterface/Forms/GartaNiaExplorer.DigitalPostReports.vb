@@ -271,9 +271,10 @@ Partial Public Class GartaNiaExplorer
 
     Private Sub BuildGallery()
         Try
-            ' The menu is cleared first so entries from the previous selection never survive, even
+            ' The menus are cleared first so entries from the previous selection never survive, even
             ' when the method exits early below.
             Me.DocumentFromTemplateButton.SubItems.Clear()
+            Me.DocumentRegistrationButtonItem.SubItems.Clear()
 
             Dim selectedFileObject As Fundamentals.Model.File = Nothing
 
