@@ -209,7 +209,7 @@ Partial Public Class GartaNiaExplorer
             progress.EndIfProgressRunning()
         End If
 
-        If Not hasPermissionToPropertyFile Then
+        If Not hasPermissionToPropertyFile AndAlso currentFile IsNot Nothing Then
             Dim sections() As String = {currentFile.Number}
             Dim noPermsMsg As String = Label.GetLabel("@GartaNiaExplorer_NoPermissionToSeeFile", sections)
             MsgBox(noPermsMsg, MsgBoxStyle.Information, Label.GetLabel("@GartaNiaExplorer_ConflictWithPermissions"), Nothing)
