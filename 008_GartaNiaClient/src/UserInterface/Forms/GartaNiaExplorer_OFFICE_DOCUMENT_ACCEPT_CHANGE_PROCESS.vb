@@ -575,7 +575,7 @@ Partial Public Class GartaNiaExplorer
                     Count > 0
             End If
             If itemFoundInTree Then
-                CType(Me.OUTree, GartaniaTreeView).LocateNode(treePath, NodeType.FileFolder, formFolderDb.FormFolderId)
+                CType(Me.OUTree, GartaniaTreeView).LocateNode(treePath, NodeType.FormFolder, formFolderDb.FormFolderId)
                 Me.FocusOuTree = True
                 ' The selection is re-checked after locating. If it is not the form folder, the
                 ' fallback node is added below.
