@@ -240,8 +240,8 @@ Namespace UserInterface.Forms
 
             Dim status = DependencyCache.InUse(My.MyApplication.Provider, LetterMailingListDependenceList, NodeType.LetterMailingList, letterMailingList.Id)
 
-            ' Delete stays enabled for every usage status except FalseEvenChildren.
-            ABDeleteButtonItem.Enabled = iPermission AndAlso status <> UseStatus.FalseEvenChildren
+            ' Delete stays enabled unless the list is in use in a way that blocks deleting it.
+            ABDeleteButtonItem.Enabled = iPermission AndAlso status <> UseStatus.UsedCanNotBeDeleted AndAlso status <> UseStatus.InUse
             ABSendButtonItem.Enabled = True
 
         End Sub
