@@ -231,13 +231,13 @@ Namespace UserInterface.Forms
         End Function
 
         Public Sub SetRibbonButtonsByLetterMailingFilter(ByVal letterMailingFilter As LetterMailingList.FilterType)
-            ' A button is checked when its flag is absent from the explorer's filter (the masked
+            ' A button is checked when its flag is absent from the given filter (the masked
             ' value is 0). For example, a filter holding only WithoutAddress unchecks the address
             ' button and leaves the other three checked.
-            ABFilterValidContactsButtonItem.Checked = (ContactGroupExplorer.LetterMailingFilter And LetterMailingList.FilterType.Valid) <= 0
-            ABFilterContactsWithoutAddressButtonItem.Checked = (ContactGroupExplorer.LetterMailingFilter And LetterMailingList.FilterType.WithoutAddress) <= 0
-            ABFilterContactsWithoutPrimaryPersonButtonItem.Checked = (ContactGroupExplorer.LetterMailingFilter And LetterMailingList.FilterType.WithoutPrimaryPerson) <= 0
-            ABFilterContactsWithoutEmailButtonItem.Checked = (ContactGroupExplorer.LetterMailingFilter And LetterMailingList.FilterType.WithoutEmail) <= 0
+            ABFilterValidContactsButtonItem.Checked = (letterMailingFilter And LetterMailingList.FilterType.Valid) <= 0
+            ABFilterContactsWithoutAddressButtonItem.Checked = (letterMailingFilter And LetterMailingList.FilterType.WithoutAddress) <= 0
+            ABFilterContactsWithoutPrimaryPersonButtonItem.Checked = (letterMailingFilter And LetterMailingList.FilterType.WithoutPrimaryPerson) <= 0
+            ABFilterContactsWithoutEmailButtonItem.Checked = (letterMailingFilter And LetterMailingList.FilterType.WithoutEmail) <= 0
 
             'reload the content of the grid by calling the proper check-changed method
             ABFilterValidContactsButtonItem_CheckedChanged(Nothing, Nothing)
@@ -411,6 +411,7 @@ Namespace UserInterface.Forms
                     ContactGroupExplorer.ItemsGridView.Refresh()
                 End If
             End If
+            CVRCompanyDialogForm.Dispose()
 
         End Sub
         Private Sub ABCreatePersonButtonItem_Click(ABContactCreatePersonButtonItem As Object, ByVal e As System.EventArgs) Handles ABCreatePersonButtonItem.Click
