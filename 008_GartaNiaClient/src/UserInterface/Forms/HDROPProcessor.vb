@@ -3,7 +3,7 @@ Namespace UserInterface.Forms
         Private Const S_OK As Integer = 0
         Private Const CF_HDROP As Integer = 15
 
-        <Runtime.InteropServices.DllImport("shell32.dll")>
+        <Runtime.InteropServices.DllImport("shell32.dll", CharSet:=Runtime.InteropServices.CharSet.Unicode)>
         Private Shared Function DragQueryFile(hDrop As IntPtr, iFile As UInteger, lpszFile As Text.StringBuilder, cch As UInteger) As UInteger
         End Function
 
