@@ -431,7 +431,7 @@ Partial Public Class MetaFormsExplorerForm
             ' MetaFormItem.ParentId, and ParentType is Module.
             _action.ParentId = CInt(MetaFormItem.Type)
             _action.ParentType = NodeType.Module
-        ElseIf FormDesignerTree.SelectedNode IsNot Nothing Then
+        ElseIf FormDesignerTree.SelectedNode IsNot Nothing AndAlso TypeOf FormDesignerTree.SelectedNode.Tag Is DesignerModelFormNode Then
 
             If TypeOf FormDesignerTree.SelectedNode.Tag Is DesignerModelFormNode Then
                 nodeItem = DirectCast(FormDesignerTree.SelectedNode.Tag, DesignerModelFormNode)
@@ -477,7 +477,7 @@ Partial Public Class MetaFormsExplorerForm
             ' node's own parent.
             _action.ParentId = 0
             _action.ParentType = NodeType.Module
-        ElseIf FormDesignerTree.SelectedNode IsNot Nothing Then
+        ElseIf FormDesignerTree.SelectedNode IsNot Nothing AndAlso TypeOf FormDesignerTree.SelectedNode.Tag Is DesignerModelFormNode Then
 
             If TypeOf FormDesignerTree.SelectedNode.Tag Is DesignerModelFormNode Then
                 nodeItem = DirectCast(FormDesignerTree.SelectedNode.Tag, DesignerModelFormNode)
