@@ -123,8 +123,8 @@ Namespace UserInterface.Forms
                     ShowList(Enums.TreeType.MetaField, FieldDesignerTree.SelectedNode)
                 End If
                 Dim oTreeNodeDataField As NodeBase = Nothing
-                If Not (FormDesignerTree.SelectedNode Is Nothing) Then
-                    oTreeNodeDataField = CType(FormDesignerTree.SelectedNode.Tag, NodeBase)
+                If Not (FieldDesignerTree.SelectedNode Is Nothing) Then
+                    oTreeNodeDataField = CType(FieldDesignerTree.SelectedNode.Tag, NodeBase)
                 End If
 
                 If (Not oTreeNodeDataField Is Nothing) Then
