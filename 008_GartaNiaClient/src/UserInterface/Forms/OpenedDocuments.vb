@@ -47,7 +47,7 @@ Public Class OpenedDocuments
             End If
             Me.OpenedDocumentImageList.Images.Add(bmp)
             Dim item As New ListViewItem
-            item.Text = docPair.Value.Title
+            If doc IsNot Nothing Then item.Text = doc.Title
             ' The tag holds the key from OpenedDocuments, not the Document itself.
             item.Tag = docPair.Key
             ' The image was added just above, so its index is the last one; images and items must
