@@ -269,7 +269,7 @@ Public Class PerformanceEvaluation
             Dim countRows As Integer = Me.PerformanceEvaluationControl1.PerformanceEvaluationGrid.Rows.Count
             Dim selectdRows As Integer
             For Each row As DataGridViewRow In Me.PerformanceEvaluationControl1.PerformanceEvaluationGrid.Rows
-                Dim isSelectdRow As Boolean
+                Dim isSelectdRow As Boolean = False
                 Try
                     ' Conversion errors are swallowed so one unreadable cell does not stop the
                     ' count.
