@@ -106,15 +106,16 @@ Public Class PerformanceEvaluationControl
                     ' Rows are found by the numeric TestType written as text in the hidden
                     ' TestTypeTextBoxColumn. An index of -1 means no row matches.
                     currRecIndex = CommonFunctions.GridFindRowIndex(Me.PerformanceEvaluationGrid, indexTestRowType, CInt(e.TestType).ToString)
-                    ' A report above zero percent takes this branch and clears the error text,
-                    ' whatever its status. The failure text is set only for reports at zero
-                    ' percent.
+                    ' A report above zero percent takes this branch. It sets the failure text
+                    ' when the status is failed and clears it otherwise. A report at zero percent
+                    ' sets the failure text only when the status is failed.
                     If currRecIndex > -1 AndAlso e.PersentOfComplete > 0 Then
                         Try
                             Me.PerformanceEvaluationGrid.Rows(currRecIndex).Cells("CurrentResultTextBoxColumn").Value =
                             e.DurationOfRun
                             Me.PerformanceEvaluationGrid.Rows(currRecIndex).Cells("PersentOfCompleteTextBoxColumn").Value = e.PersentOfComplete
-                            Me.PerformanceEvaluationGrid.Rows(currRecIndex).Cells("TestTypeNameTextBoxColumn").ErrorText = String.Empty
+                            Me.PerformanceEvaluationGrid.Rows(currRecIndex).Cells("TestTypeNameTextBoxColumn").ErrorText =
+                                If(e.StatusOfRun = StatusOfRun.CurrentTestFaileded, "Unsuccess run test", String.Empty)
                             Me.PerformanceEvaluationGrid.RefreshEdit()
                         Catch ex As Exception
 
@@ -562,10 +563,10 @@ Public Class PerformanceEvaluationControl
 
     Private Sub RecalculateEstimateTotalDuration()
 
-        ' Ceiling is applied before the division by 1000, and CInt then rounds half to even. For
-        ' example, 12345 gives 12.345 and then 12, and 2500 gives 2.5 and then 2.
+        ' Ceiling is applied after the division by 1000, so any remainder rounds up. For
+        ' example, 12345 gives 12.345 and then 13, and 2500 gives 2.5 and then 3.
         Me.CountActiveUsersProgressBarItem.Maximum = CInt(
-            Math.Ceiling(CDec(Me.CurrentRunTestInfoList.PreviouseTotalDuration)) / CDec(1000))
+            Math.Ceiling(CDec(Me.CurrentRunTestInfoList.PreviouseTotalDuration) / CDec(1000)))
 
         Me.CountActiveUsersProgressBarItem.Refresh()
 
