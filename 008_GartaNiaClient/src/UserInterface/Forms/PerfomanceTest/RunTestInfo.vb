@@ -98,9 +98,9 @@ Namespace UserInterface.Forms.PerfomanceTest
                     Case PerfomanceTestResult.TestType.PingWebServer
                         Return Images.GetBitmap(Enums.Images.PingServer, Enums.ImageResolution.Default)
                     Case PerfomanceTestResult.TestType.SmallDocument
-                        ' Small documents share the Move icon with the four file-copy tests. Big
-                        ' documents get their own Document icon.
-                        Return Images.GetBitmap(Enums.Images.Move, Enums.ImageResolution.Default)
+                        ' Small documents share the Document icon with big documents. The four
+                        ' file-copy tests use the Move icon.
+                        Return Images.GetBitmap(Enums.Images.Document, Enums.ImageResolution.Default)
                     Case PerfomanceTestResult.TestType.BigDocument
                         Return Images.GetBitmap(Enums.Images.Document, Enums.ImageResolution.Default)
                     Case PerfomanceTestResult.TestType.CopyNetworkSendFiles
