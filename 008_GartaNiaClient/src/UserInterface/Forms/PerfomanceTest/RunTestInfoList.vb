@@ -426,6 +426,9 @@ Namespace UserInterface.Forms.PerfomanceTest
                                 countOfIterations = 1
                             End If
                             RunOneTest(testInfo, e, countOfIterations)
+                            If e.Cancel Then
+                                Exit Sub
+                            End If
                         Catch ex As Exception
                             Dim interimResult As PerfomanceTestResult = Nothing
                             OnTestFailed(runningTestResult, interimResult, testInfo)
