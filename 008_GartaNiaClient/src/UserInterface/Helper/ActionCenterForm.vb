@@ -172,8 +172,10 @@ Public Class ActionCenterForm
             If settingValue IsNot Nothing Then
                 Dim dateString As String = settingValue.ValueString(Model.Setting.TypeSetting.Original, False)
                 If Not String.IsNullOrEmpty(dateString) Then
-                    If Not DateTime.TryParse(dateString.Trim(), lastDate) Then
+                    If Not DateTime.TryParse(dateString.Trim(), System.Globalization.CultureInfo.CurrentCulture, System.Globalization.DateTimeStyles.RoundtripKind, lastDate) Then
                         lastDate = MIN_DATE
+                    ElseIf lastDate.Kind = DateTimeKind.Utc AndAlso lastDate <> Model.Setting.Values.FORCE_AD_SYNCHRONIZATION Then
+                        lastDate = lastDate.ToLocalTime()
                     End If
                 End If
             End If
