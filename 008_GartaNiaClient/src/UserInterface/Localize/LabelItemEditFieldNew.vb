@@ -286,6 +286,7 @@ Namespace UserInterface.Localize
 
         Public Overrides Function ValidateAndSave() As Boolean
             SaveButton_Click(Nothing, Nothing)
+            Return IsValidated
         End Function
         ''' <summary>
         ''' Buttons are disabled while saving and are always restored in Finally. The delete button
@@ -422,10 +423,10 @@ Namespace UserInterface.Localize
         Private Sub ControlLabelRender() Handles Me.LabelRender
             Me.SaveButton.Text = Client.Label.GetLabel("@General_Save")
             Me.SaveButton.Tooltip = SaveButton.Text & " (Ctrl + S)"
-            Me.ExitButton.Tooltip = ExitButton.Text & " (Alt + F4; Esc)"
 
             Me.AliasLabel.Text = Client.Label.GetLabel("@General_Name")
             Me.ExitButton.Text = Client.Label.GetLabel("@General_Cancel")
+            Me.ExitButton.Tooltip = ExitButton.Text & " (Alt + F4; Esc)"
             Me.EditTextButtonItem.Text = Client.Label.GetLabel("@General_Edit")
             Me.DeleteCustomButton.Text = Client.Label.GetLabel("@General_RemoveCustomLabel")
 
