@@ -99,6 +99,8 @@ Public Class SynonymEditField
     Public Property FocusOnLoad() As Boolean = True
     Public Property ReloadOnCancel() As Boolean = False
 
+    Private Property SaveSucceeded() As Boolean
+
 #End Region
 
 #Region " Private Sub Form Events "
@@ -171,11 +173,12 @@ Public Class SynonymEditField
 
     Public Overrides Function ValidateAndSave() As Boolean
         ' A disabled Save button means a save is already running, so no second one is started.
+        Me.SaveSucceeded = False
         If Me.SaveButton.Enabled Then
             Me.SaveButton_Click(Nothing, Nothing)
         End If
 
-        Return Nothing
+        Return Me.SaveSucceeded
     End Function
 
     Private Sub SynonymEditField_SaveObject(ByVal sender As Object, ByVal e As SaveObjectEventArgs) Handles Me.SaveObject
@@ -198,6 +201,7 @@ Public Class SynonymEditField
             Me.RelatedSynonymsEditor.Reload(Me.Synonym.RelatedSynonyms)
         End If
         e.ObjectSaved = True
+        Me.SaveSucceeded = True
 
         RaiseEvent ObjectSaved(Me.Synonym)
     End Sub
