@@ -94,7 +94,7 @@ Public Class LocateServer
         HideDetails()
         ListView1.Items(0).Selected = True
         ' Relies on the single designer row at index 0; an empty list would throw here.
-        ListView1.Items(0).SubItems(1).Text = My.Settings.GartaNiaServer
+        ListView1.Items(0).SubItems(2).Text = My.Settings.GartaNiaServer
     End Sub
 #End Region
 
@@ -115,16 +115,15 @@ Public Class LocateServer
         MoreButton.Text = MoreButton.Text.Replace(">>", "<<")
         ServerGroupBox.Visible = True
         ServerGroupBox.Height = 178
-        ' Adds both group box heights to the current form height; e.g. with details collapsed (0),
-        ' the form grows by 178 + 0 = 178.
-        Me.Height = Me.Height + ServerGroupBox.Height + ExceptionGroupBox.Height
+        ' Adds the server group box height to the current form height, so the form grows by 178.
+        Me.Height = Me.Height + ServerGroupBox.Height
     End Sub
 
     Private Sub HideServers()
         MoreButton.Text = MoreButton.Text.Replace("<<", ">>")
         ServerGroupBox.Visible = False
+        Me.Height = Me.Height - ServerGroupBox.Height
         ServerGroupBox.Height = 0
-        Me.Height = Me.Height + ServerGroupBox.Height + ExceptionGroupBox.Height
     End Sub
 #End Region
 
@@ -141,14 +140,14 @@ Public Class LocateServer
         DetailsButton.Text = DetailsButton.Text.Replace(">>", "<<")
         ExceptionGroupBox.Visible = True
         ExceptionGroupBox.Height = 133
-        Me.Height = Me.Height + ExceptionGroupBox.Height + ServerGroupBox.Height
+        Me.Height = Me.Height + ExceptionGroupBox.Height
     End Sub
 
     Private Sub HideDetails()
         DetailsButton.Text = DetailsButton.Text.Replace("<<", ">>")
         ExceptionGroupBox.Visible = False
+        Me.Height = Me.Height - ExceptionGroupBox.Height
         ExceptionGroupBox.Height = 0
-        Me.Height = Me.Height + ExceptionGroupBox.Height + ServerGroupBox.Height
     End Sub
 #End Region
 
