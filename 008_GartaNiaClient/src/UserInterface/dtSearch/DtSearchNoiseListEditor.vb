@@ -182,7 +182,8 @@ Public Class DtSearchNoiseListEditor
 			' If the user answers No, nothing is saved and the tab stays dirty.
 			If MsgBox(Label.GetLabel("@Index_ConfirmSaveChanges", NameOfTados, vbNewLine, NameOfTados), MyButtonStyle, ListTitle) = MsgBoxResult.Yes Then
 				DtSearchNoiseList.Save(My.MyApplication.Provider, DtSearchNoiseList)
-				EnableButton(False)
+				SaveButtonIsEnabled(selectedTabIndex) = False
+				SaveToolStripButton.Enabled = SaveButtonIsEnabled(TabControl1.SelectedTabIndex)
 			End If
 		Catch ex As Exception
 			Dim MyButtonStyle2 As MsgBoxStyle = (MsgBoxStyle.Critical)
@@ -221,8 +222,13 @@ Public Class DtSearchNoiseListEditor
 				Select Case BaseClasses.GartaNiaObjectDocumentBase.GetAction(ListName, "", Me)
 					Case DialogResult.Cancel
 						e.Cancel = True
+						Exit For
 					Case DialogResult.Yes
 						SaveList(TabIndex)
+						If SaveButtonIsEnabled(TabIndex) Then
+							e.Cancel = True
+							Exit For
+						End If
 					Case DialogResult.No
 				End Select
 			End If
