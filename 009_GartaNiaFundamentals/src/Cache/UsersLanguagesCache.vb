@@ -120,7 +120,7 @@ Namespace Cache
 
                 If textToPresentPartOfGoPaExists AndAlso String.IsNullOrEmpty(textToPresentFromGoPa) = False Then
                     textToPresent = "Debug exception (67366) in GetLanguagFromUserIdOrProviders" & vbCrLf & textToPresentFromGoPa
-                    Model.Log.LogException.LogFromOutlook(Provider, textToPresentFromGoPa, False)
+                    Model.Log.LogException.LogFromOutlook(Provider, textToPresent, False)
                 End If
 
                 ' Used when both sources are invalid, or when both are valid but differ.
@@ -168,9 +168,8 @@ Namespace Cache
         ''' defined language. The caller then falls back to the providers.
         ''' </summary>
         Private Shared Function GetLanguageFromCacheDict(Provider As Model.Provider, ByRef language As Enums.Languages) As Boolean
-            If Provider.UserId > 0 Then
-                If Instance(Provider).UsersLanguagesDictCache.ContainsKey(Provider.UserId) Then
-                    language = Instance(Provider).UsersLanguagesDictCache(Provider.UserId)
+            If Provider IsNot Nothing AndAlso Provider.UserId > 0 Then
+                If Instance(Provider).UsersLanguagesDictCache.TryGetValue(Provider.UserId, language) Then
                     Return True
                 Else
                     Dim user As Model.Users.User = Nothing
