@@ -84,7 +84,7 @@ Public Class Util
     ''' <remarks></remarks>
     Public Shared Function NetBiosName(Path As String) As String
 
-        Return NoProvider(Path.Replace("/", "\"))
+        Return NoProvider(Path).Replace("/", "\")
 
     End Function
 
