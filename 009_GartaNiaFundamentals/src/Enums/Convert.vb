@@ -379,10 +379,10 @@ Public Class Convert
       Case Else
         If provider IsNot Nothing Then
           Try
-            ' The flag is set before the setting is read. If reading throws, lang stays Danish
-            ' while the flag still reports True.
-            isDefinedBySetting = True
+            ' The flag is set only after the setting is read. If reading throws, lang stays Danish
+            ' and the flag is left as it was.
             lang = Fundamentals.Model.Setting.Values.GetCurrentLanguage(provider)
+            isDefinedBySetting = True
           Catch ex As Exception
           End Try
         End If
@@ -606,8 +606,8 @@ Public Class Convert
   End Function
 
   ''' <summary>
-  ''' Equality groups are symmetric. RegisterShortcut and CriteriaShortcut count as equal to each
-  ''' other but not to Register or Criteria. Project equals ProjectShortcut but not ProjectLink. All
+  ''' Equality groups are symmetric. Register equals RegisterShortcut and Criteria equals
+  ''' CriteriaShortcut. Project equals ProjectShortcut but not ProjectLink. All
   ''' other types compare directly.
   ''' </summary>
   Public Shared Function IsNodeTypeOrItsShortCutEqual(ByVal firstNodeType As NodeType, ByVal secondNodeType As NodeType) As Boolean
@@ -630,9 +630,17 @@ Public Class Convert
         End Select
 
 
-      Case NodeType.RegisterShortcut, NodeType.CriteriaShortcut
+      Case NodeType.Register, NodeType.RegisterShortcut
         Select Case secondNodeType
-          Case NodeType.RegisterShortcut, NodeType.CriteriaShortcut
+          Case NodeType.Register, NodeType.RegisterShortcut
+            Return True
+          Case Else
+            Return False
+        End Select
+
+      Case NodeType.Criteria, NodeType.CriteriaShortcut
+        Select Case secondNodeType
+          Case NodeType.Criteria, NodeType.CriteriaShortcut
             Return True
           Case Else
             Return False
