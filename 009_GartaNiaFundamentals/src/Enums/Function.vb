@@ -430,7 +430,7 @@ Namespace Enums
         <Label("@General_ViewPermissions"), DescriptionItem("@Description_ViewPermissions"), FunctionGroup("@Permission_List")> Permissions_ViewRights = 44000
         <Label("@General_SetPermissions"), DescriptionItem("@Description_SetPermissions"), FunctionGroup("@Permission_List")> Permissions_SetRights = 44001
         <Label("@General_SetPermissionOnOwnDocuments"), DescriptionItem("@Description_SetPermissionOnOwnDocuments"), FunctionGroup("@Permission_List")> Permissions_SetPermissionOnOwnDocuments = 44002
-        <Label("@Function_SetPermissionsOnOwnDocFolder"), DescriptionItem("@@Function_SetPermissionsOnOwnDocFolderDescription"), FunctionGroup("@Permission_List")> Permissions_SetPermissionOnOwnFileFolder = 44003
+        <Label("@Function_SetPermissionsOnOwnDocFolder"), DescriptionItem("@Function_SetPermissionsOnOwnDocFolderDescription"), FunctionGroup("@Permission_List")> Permissions_SetPermissionOnOwnFileFolder = 44003
         <Label("@Function_SetPermissionsOnOwnFile"), DescriptionItem("@Function_SetPermissionsOnOwnFileDescription"), FunctionGroup("@Permission_List")> Permissions_SetPermissionOnOwnFile = 44004
 
         ' Subjects
