@@ -45,6 +45,8 @@ Partial Public Class Label
 						toReturn = "Not initialized"
 					ElseIf LanguageInt = 0 Then
 						toReturn = "Unknown (0)"
+					Else
+						toReturn = "Unknown (" + LanguageInt.ToString() + ")"
 					End If
 				End If
 				Return toReturn
