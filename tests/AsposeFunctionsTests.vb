@@ -121,4 +121,19 @@ Public Class AsposeFunctionsTests
         Assert.InRange(saved.Values(0).Width, 143, 800)
     End Sub
 
+    ''' <summary>A page whose content reaches the right and bottom edges keeps its last column and row when its white borders are cropped.</summary>
+    <Fact>
+    Public Sub CroppingKeepsContentOnTheLastColumnAndRow()
+        Using page As New Drawing.Bitmap(40, 30, Drawing.Imaging.PixelFormat.Format24bppRgb)
+            Using paint = Drawing.Graphics.FromImage(page)
+                paint.Clear(Drawing.Color.White)
+            End Using
+            page.SetPixel(0, 0, Drawing.Color.Black)
+            page.SetPixel(39, 29, Drawing.Color.Black)
+            Using cropped = Gartania.AsposeFunctions.CropBorders.CropWhiteBorders(page)
+                Assert.Equal(New Drawing.Size(40, 30), cropped.Size)
+            End Using
+        End Using
+    End Sub
+
 End Class
