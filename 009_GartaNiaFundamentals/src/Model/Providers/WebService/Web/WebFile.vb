@@ -138,7 +138,7 @@ Namespace Model.Providers.WebService.Web
         Public Overrides Function LoadAll() As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Web.WebFile)
 
             Dim request As New Provider.Request()
-            Dim response As Provider.Response = WebServiceProvider.Execute(10301004, request)
+            Dim response As Provider.Response = WebServiceProvider.Execute(10302004, request)
 
             If response.ServerReturnedNull Then
 
