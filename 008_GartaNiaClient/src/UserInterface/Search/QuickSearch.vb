@@ -1147,7 +1147,9 @@ Public Class QuickSearch
         End If
         Dim flags As TextFormatFlags = TextFormatFlags.SingleLine
         MyBase.OnPaint(e)
-        e.Graphics.FillRectangle(New SolidBrush(fillColor), 0, 0, Me.Width, Me.Height)
+        Using fillBrush As New SolidBrush(fillColor)
+            e.Graphics.FillRectangle(fillBrush, 0, 0, Me.Width, Me.Height)
+        End Using
 
         Dim imgWidth = 16
         Dim imgHeight = 16
