@@ -79,7 +79,11 @@ Public Class AnimationWithFadeForm
             e.Graphics.DrawImage(CurrentImage, m_DisplayRectangle, 0, 0, CurrentImage.Width, CurrentImage.Height, GraphicsUnit.Pixel)
             ' The overlay is drawn only while the worker runs, so a stopped show displays the
             ' image without any fade.
-            If BackgroundWorkerSlideShow.IsBusy = True Then e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(m_Alpha, BackColor)), Me.ClientRectangle)
+            If BackgroundWorkerSlideShow.IsBusy = True Then
+                Using fadeBrush As New SolidBrush(Color.FromArgb(m_Alpha, BackColor))
+                    e.Graphics.FillRectangle(fadeBrush, Me.ClientRectangle)
+                End Using
+            End If
         End If
     End Sub
 
