@@ -213,8 +213,9 @@ Public Class ArchivingAction
                     Dim archivingItem As New ArchivingItem(documentEmail)
                     archivingItem.State = ArchivingDlg.DocumentEmailState.FinishedWithWarnings
                     archivingItem.ImportEmailResult = importEmailResult
-                    Dim warningForm As New Archiving.WarningsForm(archivingItem)
-                    warningForm.ShowDialog()
+                    Using warningForm As New Archiving.WarningsForm(archivingItem)
+                        warningForm.ShowDialog()
+                    End Using
                 End If
             End If
         Catch ex As Exception
