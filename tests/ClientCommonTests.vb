@@ -1,7 +1,8 @@
 Imports GartaNia.Client.Common.Archiving
 Imports GartaNia.Fundamentals.Model
 
-' 003 GartaNiaClientCommon: the archiving report that follows an e-mail import.
+' 003 GartaNiaClientCommon: the archiving report that follows an e-mail import, and the decrypt
+' dialog of its PDF attachments.
 Public Class ClientCommonTests
 
     ''' <summary>
@@ -94,6 +95,37 @@ Public Class ClientCommonTests
         Dim pages = OfficeFilesTests.PdfPages(target)
         Assert.Equal(3, pages.Count)
         Assert.Contains("Dear Bob", pages(0))
+    End Sub
+
+    ''' <summary>
+    ''' A password typed into the decrypt dialog and then given up for import as protected (the box
+    ''' ticked, OK) decrypted nothing, so it is not saved for the sender.
+    ''' </summary>
+    <Fact>
+    Public Sub APasswordGivenUpForImportAsProtectedIsNotSavedForTheSender()
+        Dim pdf = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString() & ".pdf")
+        IO.File.WriteAllBytes(pdf, New Byte(99) {})
+        GartaNia.Client.Common.DecryptDocumentForm.CurrentSenderEmailAddress = "anna@example.org"
+        Dim result = Windows.Forms.DialogResult.None
+        Dim dialog As New Threading.Thread(Sub()
+                                               Using form As New GartaNia.Client.Common.DecryptDocumentForm("Offer", pdf, True)
+                                                   result = form.ShowDialog()
+                                               End Using
+                                           End Sub) With {.IsBackground = True}
+        dialog.SetApartmentState(Threading.ApartmentState.STA)
+        dialog.Start()
+        Try
+            Dim shown = ExplorerTry.WaitForForm("DecryptDocumentForm")
+            Dim controls = ExplorerTry.OnUi(shown, Function() AdministrationTry.AllControls(shown))
+            UserInput.TypeInto(controls.Single(Function(c) c.Name = "PasswordTextBox"), "guess")
+            UserInput.Press(controls.Single(Function(c) c.Name = "ImportAsPasswordProtectedCheckBox"))
+            UserInput.Press(controls.Single(Function(c) c.Name = "OkButton"))
+            Assert.True(dialog.Join(TimeSpan.FromSeconds(30)), "The dialog did not close.")
+        Finally
+            GartaNia.Client.Common.DecryptDocumentForm.CurrentSenderEmailAddress = ""
+        End Try
+        Assert.Equal(Windows.Forms.DialogResult.OK, result)
+        Assert.Equal("", GartaNia.Client.Common.DecryptDocumentForm.SavedPassowrdForPDFDecryption.GetSavedPasswordForPdfDecryption("anna@example.org"))
     End Sub
 
 End Class
