@@ -127,7 +127,7 @@ Public Class ExtensionHelper
 
             ' GetExtension keeps the dot, which matches the "*.ext" entries. The case-insensitive
             ' search means "Mail.EML" and "mail.eml" both count as email.
-            If Not String.IsNullOrEmpty(ext) AndAlso (SupportedEmailFormat.IndexOf(ext, StringComparison.OrdinalIgnoreCase) > -1) Then
+            If Not String.IsNullOrEmpty(ext) AndAlso ((SupportedEmailFormat & ";").IndexOf("*" & ext & ";", StringComparison.OrdinalIgnoreCase) > -1) Then
                 returnValue = True
             End If
         End If
@@ -149,7 +149,7 @@ Public Class ExtensionHelper
             [extension] = "." + [extension]
         End If
 
-        If SupportedEmailFormat.IndexOf([extension], StringComparison.OrdinalIgnoreCase) > -1 Then
+        If (SupportedEmailFormat & ";").IndexOf("*" & [extension] & ";", StringComparison.OrdinalIgnoreCase) > -1 Then
             returnValue = True
         End If
 
@@ -198,7 +198,7 @@ Public Class ExtensionHelper
             [extension] = "." + [extension]
         End If
 
-        If SupportedImagesFormat.IndexOf([extension], StringComparison.OrdinalIgnoreCase) > -1 Then
+        If (SupportedImagesFormat & ";").IndexOf("*" & [extension] & ";", StringComparison.OrdinalIgnoreCase) > -1 Then
             returnValue = True
         End If
 
@@ -216,7 +216,7 @@ Public Class ExtensionHelper
             [extension] = "." + [extension]
         End If
 
-        If SupportedVideosFormat.IndexOf([extension], StringComparison.OrdinalIgnoreCase) > -1 Then
+        If (SupportedVideosFormat & ";").IndexOf("*" & [extension] & ";", StringComparison.OrdinalIgnoreCase) > -1 Then
             returnValue = True
         End If
         Return returnValue
@@ -228,7 +228,7 @@ Public Class ExtensionHelper
         If Not String.IsNullOrEmpty(fileName) Then
             Dim ext As String = IO.Path.GetExtension(fileName)
 
-            If Not String.IsNullOrEmpty(ext) AndAlso (SupportedImagesFormat.IndexOf(ext, StringComparison.OrdinalIgnoreCase) > -1) Then
+            If Not String.IsNullOrEmpty(ext) AndAlso ((SupportedImagesFormat & ";").IndexOf("*" & ext & ";", StringComparison.OrdinalIgnoreCase) > -1) Then
                 returnValue = True
             End If
         End If
@@ -242,7 +242,7 @@ Public Class ExtensionHelper
         If Not String.IsNullOrEmpty(fileName) Then
             Dim ext As String = IO.Path.GetExtension(fileName)
 
-            If Not String.IsNullOrEmpty(ext) AndAlso (SupportedVideosFormat.IndexOf(ext, StringComparison.OrdinalIgnoreCase) > -1) Then
+            If Not String.IsNullOrEmpty(ext) AndAlso ((SupportedVideosFormat & ";").IndexOf("*" & ext & ";", StringComparison.OrdinalIgnoreCase) > -1) Then
                 returnValue = True
             End If
         End If
