@@ -61,6 +61,14 @@ Public Class ClientCommonTests
         Next
     End Sub
 
+    ''' <summary>An attached file without an extension is neither a mail nor a picture or video.</summary>
+    <Fact>
+    Public Sub AnAttachmentWithoutExtensionIsNeitherAMailNorMedia()
+        Dim attachment As New GartaNia.Client.Common.ImportOutlookMessages.MailAttachment(Nothing, Nothing) With {.Name = "README", .Extension = ""}
+        Assert.False(attachment.IsEmailAttachment)
+        Assert.False(attachment.IsMediaAttachment)
+    End Sub
+
     <Fact>
     Public Sub ComposesAWordAndAPdfAttachmentOfAnOutlookMailIntoOnePdfBehindTheAsposeCheck()
         Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString())
