@@ -113,9 +113,9 @@ Public Class AddPropertyForm
       ErrorProvider.SetError(Me.PropertyNameTextBox,
                              Label.GetLabel("@General_EnteredNameTooLong", Provider))
     Else
-      ' A letter or underscore followed by at least one letter, digit or underscore, so accepted
-      ' names have two or more characters; e.g. "_a1" passes, "1a" does not.
-      Dim nameRegex As New Regex("(\p{L}|_){1,255}(\p{L}|\d|_){1,255}")
+      ' A letter or underscore followed by letters, digits or underscores, with a letter or digit
+      ' after any leading '_'; e.g. "x" and "_a1" pass, "1a" and "__" do not.
+      Dim nameRegex As New Regex("(?=_*(\p{L}|\d))(\p{L}|_)(\p{L}|\d|_){0,254}")
       Dim isCorrectName As Boolean = False
       Dim matches As MatchCollection = nameRegex.Matches(PropertyName)
       If matches IsNot Nothing AndAlso matches.Count <> 0 Then
