@@ -239,6 +239,32 @@ Partial Public Class StudioTests
         Assert.Equal("contractOwner", Assert.Single(WorkflowVersion.LoadLatestVersion(_provider, 1).WorkflowVersionProperties).Name)
     End Sub
 
+    ''' <summary>A property of a one-letter name, added in the designer window of workflow 1, is taken and stored by Save.</summary>
+    <Fact>
+    Public Sub AddPropertyInTheDesignerTakesAOneLetterName()
+        InStudio(Sub(studio)
+                     WhenShown("Form", Sub(box) UserInput.Press(Find(Of Button)(box, "save")))
+                     WhenShown("DesignWorkflowForm", Sub(form)
+                                                         WhenShown("AddPropertyForm", Sub(dialog)
+                                                                                          UserInput.TypeInto(Find(Of TextBox)(dialog, "PropertyNameTextBox"), "x")
+                                                                                          UserInput.Press(Find(Of ComboBox)(dialog, "PropertyTypeComboBox"))
+                                                                                          UserInput.Keys("Down", "Return")
+                                                                                          UserInput.Press(Find(Of Button)(dialog, "OkButton"))
+                                                                                      End Sub)
+                                                         UserInput.Press(FindItem(form, "AddPropertyButtonItem"))
+                                                         Settle()
+                                                         UserInput.Press(FindItem(form, "SaveButtonItem"))
+                                                         Settle()
+                                                         UserInput.Press(DirectCast(Member(form, "Office2007StartButton"), DevComponents.DotNetBar.BaseItem))
+                                                         Settle()
+                                                         UserInput.Press(DirectCast(Member(form, "ExitButtonItem"), DevComponents.DotNetBar.BaseItem))
+                                                         Settle()
+                                                     End Sub)
+                     OpenInDesigner(studio, 1)
+                 End Sub)
+        Assert.Contains("x", WorkflowVersion.LoadLatestVersion(_provider, 1).WorkflowVersionProperties.Select(Function(p) p.Name))
+    End Sub
+
     ''' <summary>A double-click on the workflow's row of the main window's grid (the designer window opens after its warning).</summary>
     Private Shared Sub OpenInDesigner(studio As ManagementStudio, workflowId As Integer)
         Dim grid = Find(Of DataGridView)(studio, "CustomDataGridViewX")
