@@ -215,6 +215,29 @@ Partial Public Class StudioTests
     End Sub
 
     <Fact>
+    Public Sub MonitorFiltersRunningInstancesByTheirStartOnly()
+        Global.GartaNia.Workflow.ActivitiesV1.WebService.Shared.GartaNiaWebServerUrl = _url & "/GartaNia/GartaNiaWebServer/Service.asmx"
+        Dim startedEnabled, completedEnabled As Boolean
+        InStudio(Sub(studio)
+                     Click(studio.MonitorRibbonTabItem)
+                     Dim filter = studio.MonitorArea.InstanceFilterControl
+                     ' The states listed: All, Initial, Suspended, NotRunning, Running, Completed.
+                     Click(Find(Of ComboBox)(filter, "StateComboBoxEx"))
+                     UserInput.Keys("Down", "Down", "Down", "Down", "Return")
+                     Settle()
+                     Assert.Equal(Global.GartaNia.Fundamentals.Enums.Workflow.WorkflowInstanceState.Running, filter.CurrentState)
+                     startedEnabled = Find(Of Control)(filter, "StartedDateFilterControl").Enabled
+                     completedEnabled = Find(Of Control)(filter, "CompletedDateFilterControl").Enabled
+                     ' All again, the filter the studio keeps for the next start.
+                     Click(Find(Of ComboBox)(filter, "StateComboBoxEx"))
+                     UserInput.Keys("Up", "Up", "Up", "Up", "Return")
+                     Settle()
+                 End Sub)
+        Assert.True(startedEnabled)
+        Assert.False(completedEnabled)
+    End Sub
+
+    <Fact>
     Public Sub MonitorAbortsInstancesAndStartsAndStopsPolling()
         Global.GartaNia.Workflow.ActivitiesV1.WebService.Shared.GartaNiaWebServerUrl = _url & "/GartaNia/GartaNiaWebServer/Service.asmx"
         Dim aborted As String = Nothing, polling As Boolean, stopped As Boolean
