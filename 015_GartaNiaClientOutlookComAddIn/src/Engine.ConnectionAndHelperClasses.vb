@@ -338,6 +338,7 @@ Class ExceptionHandler
         Else
             Dim form As Forms.ExceptionMessage = New Forms.ExceptionMessage(e.Exception)
             form.ShowDialog()
+            form.Dispose()
         End If
     End Sub
 End Class
