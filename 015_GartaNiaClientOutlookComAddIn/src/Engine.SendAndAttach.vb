@@ -339,6 +339,7 @@ Partial Public Class Engine
         Else
             Dim msg As New Forms.ExceptionMessage(e.ADXError)
             msg.ShowDialog()
+            msg.Dispose()
         End If
         e.Handled = True
     End Sub
