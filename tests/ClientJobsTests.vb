@@ -335,6 +335,34 @@ Public Class ClientJobsTests
     End Sub
 
     ''' <summary>
+    ''' A word edited in its cell and then deleted with Delete is recorded as deleted only, so a
+    ''' save does not write the edit of the deleted word again.
+    ''' </summary>
+    <Fact>
+    Public Sub Synonyms_AWordEditedAndThenDeletedIsOnlyDeleted()
+        Dim provider = SignIn("demo", "demo")
+        Dim car = Synonym.Create(provider)
+        car.Word = "car"
+        Dim editor As Global.GartaNia.Client.RelatedSynonyms = Nothing
+        RunForm(Function()
+                    Dim host As New Windows.Forms.Form()
+                    editor = New Global.GartaNia.Client.RelatedSynonyms(New GartaNiaObjectList(Of Synonym) From {car}) With {.Dock = Windows.Forms.DockStyle.Fill}
+                    host.Controls.Add(editor)
+                    Return host
+                End Function,
+                Sub(form, pump)
+                    Dim grid = Member(Of Windows.Forms.DataGridView)(editor, "RelatedSynonymsGrid")
+                    grid.Rows(0).Cells(0).Value = "vehicle"
+                    grid.Rows(0).Selected = True
+                    UserInput.Press(Member(Of DevComponents.DotNetBar.ButtonItem)(editor, "DeleteButton"))
+                    pump(20, Function() grid.Rows.Count = 0)
+                End Sub)
+
+        Assert.Same(car, Assert.Single(editor.DeletedSynonyms))
+        Assert.Empty(editor.EditedSynonyms)
+    End Sub
+
+    ''' <summary>
     ''' The synonyms editor refuses a word that stands twice (whatever its case) and an empty row.
     ''' </summary>
     <Fact>
