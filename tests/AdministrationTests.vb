@@ -187,6 +187,16 @@ Public Class AdministrationTests
         Assert.Contains(Records(data, "DtSearchNoiseList"), Function(r) CStr(r.Attribute("tableId")) = "51" AndAlso CStr(r.Attribute("noiseList")) = "the and of to a an")
         Assert.Contains(Records(data, "PropertyChangeRule"), Function(r) CStr(r.Attribute("name")) = "Contract expiry date" AndAlso CStr(r.Attribute("propertyChangeRuleId")) = "1")
     End Sub
+
+    ''' <summary>
+    ''' The diagnostics' services stepped with Forward to the last and Back once: Forward is on again.
+    ''' </summary>
+    <Fact>
+    Public Sub Diagnostics_ForwardIsOnAgainAfterAStepBackFromTheLastService()
+        Dim data As XDocument = Nothing
+        Dim output = RunJob("DiagnosticsSteps", data)
+        Assert.Contains("forward after a step back: True" & vbLf, output)
+    End Sub
 End Class
 
 ''' <summary>
@@ -737,5 +747,27 @@ Public Module AdministrationWindowsTry
             Settle(form)
             Console.WriteLine("events of " & OnUi(form, Function() services.Items(index).Text & ": " & String.Join(" | ", events.Items.Cast(Of Windows.Forms.ListViewItem)().Select(Function(i) i.Text & " " & i.SubItems(1).Text))))
         Next
+    End Sub
+End Module
+
+''' <summary>
+''' The diagnostics' services: the last but one clicked, Forward steps to the last and Back one back.
+''' </summary>
+Public Module DiagnosticsStepsTry
+    Public Sub Run(explorer As Windows.Forms.Form)
+        ClickPanelButton(explorer, "DiagnosticsButtonItem")
+        Dim form = ExplorerTry.WaitForForm("Diagnostics")
+        Settle(form)
+        UserInput.Press(CType(ExplorerTry.Member(form, "ServicesTabItem"), DevComponents.DotNetBar.TabItem))
+        Settle(form)
+        Dim services = CType(ExplorerTry.Member(form, "ServicesListView"), Windows.Forms.ListView)
+        UserInput.ClickAt(services, OnUi(form, Function() services.Items(services.Items.Count - 2).Bounds.Location + New Drawing.Size(20, 5)))
+        Settle(form)
+        Dim forward = CType(ExplorerTry.Member(form, "ForwardButtonItem"), DevComponents.DotNetBar.BaseItem)
+        UserInput.Press(forward)
+        Settle(form)
+        UserInput.Press(CType(ExplorerTry.Member(form, "BackButtonItem"), DevComponents.DotNetBar.BaseItem))
+        Settle(form)
+        Console.WriteLine("forward after a step back: " & OnUi(form, Function() forward.Enabled))
     End Sub
 End Module
