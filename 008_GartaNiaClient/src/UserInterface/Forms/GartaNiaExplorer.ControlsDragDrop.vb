@@ -224,10 +224,8 @@ Namespace UserInterface.Forms
                                 'then the dragged file will be an a version (when the extensions are adjacent)
                                 Dim indexOfSeparator As Integer = fileNames(0).LastIndexOf(".")
                                 ' The extension keeps its dot: "report.v2.pdf" gives ".pdf". A
-                                ' name with no dot makes LastIndexOf return -1, Substring then
-                                ' throws, and the Catch below ends the whole drop, including the
-                                ' tree-move blocks.
-                                Dim fileExtension As String = fileNames(0).Substring(indexOfSeparator)
+                                ' name with no dot gives an empty extension.
+                                Dim fileExtension As String = If(indexOfSeparator >= 0, fileNames(0).Substring(indexOfSeparator), String.Empty)
 
                                 Dim fileDestDocument As Fundamentals.Model.Document = Gartania.CacheHelperFunctions.DocumentCache.LoadById(Client.Common.MyApplication.Provider, filesDestinationNode.Id)
 
