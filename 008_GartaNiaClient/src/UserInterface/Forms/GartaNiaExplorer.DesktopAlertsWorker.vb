@@ -393,11 +393,12 @@ Namespace UserInterface.Forms
 
         Public Sub DesktopAlertsWorkerStart()
             ' A new worker is created only when none exists or the previous one has finished.
-            ' DoWork has no exit from its loop, so once a worker is running, later calls do
-            ' nothing.
+            ' DoWork leaves its loop only when the form is disposed, so once a worker is running,
+            ' later calls do nothing.
             If DesktopAlertsWorker Is Nothing OrElse Not DesktopAlertsWorker.IsBusy Then
                 DesktopAlertsWorker = New System.ComponentModel.BackgroundWorker()
                 DesktopAlertsWorker.WorkerReportsProgress = False
+                DesktopAlertsWorker.WorkerSupportsCancellation = True
                 DesktopAlertsWorker.RunWorkerAsync()
             End If
         End Sub
@@ -405,7 +406,7 @@ Namespace UserInterface.Forms
         Private Sub DesktopAlertsWorker_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles DesktopAlertsWorker.DoWork
             ' The first check happens 5 s after the worker starts.
             Thread.Sleep(5000)
-            While True
+            While Not DirectCast(sender, System.ComponentModel.BackgroundWorker).CancellationPending
                 ' While the window is hidden, nothing is fetched; the loop only waits one period
                 ' and checks again.
                 If Me.Visible Then

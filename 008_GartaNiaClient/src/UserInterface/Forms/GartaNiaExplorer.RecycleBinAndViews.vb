@@ -194,6 +194,7 @@ Partial Public Class GartaNiaExplorer
 		UserBackgroundWorker?.CancelAsync()
 		ContactBackgroundWorker?.CancelAsync()
 		GeneralPermissionBackgroundWorker?.CancelAsync()
+		DesktopAlertsWorker?.CancelAsync()
 	End Sub
 
 #Region "EmptyRecycleBinItem"
