@@ -85,7 +85,7 @@ Partial Public Class GartaNiaExplorer
             MyApplication.DocumentMultipleBaseHostWithoutCreateNew.Visible Then
 
             Dim attachedDocumentExplorer As OUTreeExplorer
-            attachedDocumentExplorer = MyApplication.DocumentMultipleBaseHost.FindDocumentExplorerOfSelectedPropertyHandler()
+            attachedDocumentExplorer = MyApplication.DocumentMultipleBaseHostWithoutCreateNew.FindDocumentExplorerOfSelectedPropertyHandler()
             If attachedDocumentExplorer IsNot Nothing Then
                 'if explorer is nothing or we request the selected item for the given explorer without an explorer specified
                 If getAllSelectedItems OrElse (Not getAllSelectedItems AndAlso attachedDocumentExplorer Is explorer) Then
