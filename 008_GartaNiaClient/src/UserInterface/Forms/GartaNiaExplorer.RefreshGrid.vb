@@ -526,7 +526,7 @@ Namespace UserInterface.Forms
                 ' When the document host is visible, its explorer with the focused grid takes
                 ' precedence over the main explorers.
                 If MyApplication.DocumentMultipleBaseHostWithoutCreateNew IsNot Nothing AndAlso MyApplication.DocumentMultipleBaseHostWithoutCreateNew.Visible Then
-                    Dim lastSelectedPropertyHandler = MyApplication.DocumentMultipleBaseHost.FindDocumentExplorerOfSelectedPropertyHandler
+                    Dim lastSelectedPropertyHandler = MyApplication.DocumentMultipleBaseHostWithoutCreateNew.FindDocumentExplorerOfSelectedPropertyHandler
                     If lastSelectedPropertyHandler IsNot Nothing Then
                         Dim lastSelectedOUTreeExplorer = TryCast(lastSelectedPropertyHandler, OUTreeExplorer)
 
