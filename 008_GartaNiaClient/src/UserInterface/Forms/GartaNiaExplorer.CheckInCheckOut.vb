@@ -295,7 +295,7 @@ Partial Public Class GartaNiaExplorer
             If result = DialogResult.OK Then
                 UpdateAfterCheckIn(document)
                 If Common.MyApplication.DocumentMultipleBaseHostWithoutCreateNew IsNot Nothing AndAlso Common.MyApplication.DocumentMultipleBaseHostWithoutCreateNew.Visible Then
-                    Common.MyApplication.DocumentMultipleBaseHost.FindAndRefreshDocumentsExplorerByDocumentId(document.Id)
+                    Common.MyApplication.DocumentMultipleBaseHostWithoutCreateNew.FindAndRefreshDocumentsExplorerByDocumentId(document.Id)
                 End If
             End If
         ElseIf Not ActionModel.DocumentAction.ExistsDialogWithTheSameDocument(document.Id) Then
@@ -338,7 +338,7 @@ Partial Public Class GartaNiaExplorer
                 document = checkInForm.Document
                 UpdateAfterCheckIn(document)
                 If Common.MyApplication.DocumentMultipleBaseHostWithoutCreateNew IsNot Nothing AndAlso Common.MyApplication.DocumentMultipleBaseHostWithoutCreateNew.Visible Then
-                    Common.MyApplication.DocumentMultipleBaseHost.FindAndRefreshDocumentsExplorerByDocumentId(document.Id)
+                    Common.MyApplication.DocumentMultipleBaseHostWithoutCreateNew.FindAndRefreshDocumentsExplorerByDocumentId(document.Id)
                 End If
             End If
             checkInForm.Dispose()
