@@ -479,12 +479,14 @@ Partial Public Class GartaNiaExplorer
             ' The poll uses its own clone with the offline event turned off, so the settings of
             ' MyApplication.Provider are not changed by the background thread.
             Dim clonedProvider As Fundamentals.Model.Providers.WebService.Provider = MyApplication.Provider.Clone()
-            clonedProvider.WebServerOfflineEventAllowed = False
+            Try
+                clonedProvider.WebServerOfflineEventAllowed = False
 
-            alertsCount = Model.Alert.Alert.GetNewAlertsCount(clonedProvider)
-
-            If clonedProvider IsNot Nothing Then clonedProvider.Dispose()
-            clonedProvider = Nothing
+                alertsCount = Model.Alert.Alert.GetNewAlertsCount(clonedProvider)
+            Finally
+                If clonedProvider IsNot Nothing Then clonedProvider.Dispose()
+                clonedProvider = Nothing
+            End Try
         Catch ex As Exception
             alertsCount = -1
             ' An unreachable endpoint is not logged. Other errors are logged through a fresh
