@@ -435,16 +435,18 @@ Partial Public Class GartaNiaExplorer
 
     Public Sub AlertWorkerStart()
         ' A new worker starts only when none exists or the last one has stopped. The DoWork loop
-        ' ends only if reloading throws, so calling this while the worker runs does nothing.
+        ' ends only if reloading throws or the form is disposed, so calling this while the worker
+        ' runs does nothing.
         If AlertBackgroundWorker Is Nothing OrElse Not AlertBackgroundWorker.IsBusy Then
             AlertBackgroundWorker = New BackgroundWorker()
             AlertBackgroundWorker.WorkerReportsProgress = False
+            AlertBackgroundWorker.WorkerSupportsCancellation = True
             AlertBackgroundWorker.RunWorkerAsync()
         End If
     End Sub
 
     Private Sub AlertWorker_DoWork(sender As Object, e As DoWorkEventArgs) Handles AlertBackgroundWorker.DoWork
-        Do
+        Do Until DirectCast(sender, BackgroundWorker).CancellationPending
             ' Only load alerts if form is visible otherwise put worker to sleep.
             If Me.Visible Then
                 Try

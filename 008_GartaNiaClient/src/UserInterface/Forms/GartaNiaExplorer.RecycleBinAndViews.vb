@@ -195,6 +195,7 @@ Partial Public Class GartaNiaExplorer
 		ContactBackgroundWorker?.CancelAsync()
 		GeneralPermissionBackgroundWorker?.CancelAsync()
 		DesktopAlertsWorker?.CancelAsync()
+		AlertBackgroundWorker?.CancelAsync()
 	End Sub
 
 #Region "EmptyRecycleBinItem"
