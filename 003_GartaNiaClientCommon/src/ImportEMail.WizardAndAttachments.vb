@@ -438,7 +438,7 @@ Partial Public Class ImportEMail
                         item.IsNeedImport = True
                     Else
                         'if archive item is already imported, then set IsNeedImport to false
-                        If item.Extension = "zip" OrElse item.Extension = ".zip" Then
+                        If String.Equals(item.Extension, "zip", StringComparison.OrdinalIgnoreCase) OrElse String.Equals(item.Extension, ".zip", StringComparison.OrdinalIgnoreCase) Then
                             If (HasArchiveItems(attachmentList)) Then
                                 item.IsNeedImport = False
                             End If
