@@ -523,7 +523,7 @@ Partial Public Class GartaNiaExplorer
     Get
       Dim documentExplorer As ExplorerBase = Nothing
       If Not Common.MyApplication.DocumentMultipleBaseHostWithoutCreateNew Is Nothing AndAlso Common.MyApplication.DocumentMultipleBaseHostWithoutCreateNew.Visible AndAlso Common.MyApplication.DocumentMultipleBaseHostWithoutCreateNew.Focused Then
-        documentExplorer = Common.MyApplication.DocumentMultipleBaseHost.FindDocumentExplorerOfSelectedPropertyHandler()
+        documentExplorer = Common.MyApplication.DocumentMultipleBaseHostWithoutCreateNew.FindDocumentExplorerOfSelectedPropertyHandler()
       End If
 
       If Not documentExplorer Is Nothing Then
