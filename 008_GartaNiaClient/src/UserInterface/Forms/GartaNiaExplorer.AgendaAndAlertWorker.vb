@@ -435,16 +435,18 @@ Partial Public Class GartaNiaExplorer
 
     Public Sub AlertWorkerStart()
         ' A new worker starts only when none exists or the last one has stopped. The DoWork loop
-        ' ends only if reloading throws, so calling this while the worker runs does nothing.
+        ' ends only if reloading throws or the form is disposed, so calling this while the worker
+        ' runs does nothing.
         If AlertBackgroundWorker Is Nothing OrElse Not AlertBackgroundWorker.IsBusy Then
             AlertBackgroundWorker = New BackgroundWorker()
             AlertBackgroundWorker.WorkerReportsProgress = False
+            AlertBackgroundWorker.WorkerSupportsCancellation = True
             AlertBackgroundWorker.RunWorkerAsync()
         End If
     End Sub
 
     Private Sub AlertWorker_DoWork(sender As Object, e As DoWorkEventArgs) Handles AlertBackgroundWorker.DoWork
-        Do
+        Do Until DirectCast(sender, BackgroundWorker).CancellationPending
             ' Only load alerts if form is visible otherwise put worker to sleep.
             If Me.Visible Then
                 Try
@@ -479,12 +481,14 @@ Partial Public Class GartaNiaExplorer
             ' The poll uses its own clone with the offline event turned off, so the settings of
             ' MyApplication.Provider are not changed by the background thread.
             Dim clonedProvider As Fundamentals.Model.Providers.WebService.Provider = MyApplication.Provider.Clone()
-            clonedProvider.WebServerOfflineEventAllowed = False
+            Try
+                clonedProvider.WebServerOfflineEventAllowed = False
 
-            alertsCount = Model.Alert.Alert.GetNewAlertsCount(clonedProvider)
-
-            If clonedProvider IsNot Nothing Then clonedProvider.Dispose()
-            clonedProvider = Nothing
+                alertsCount = Model.Alert.Alert.GetNewAlertsCount(clonedProvider)
+            Finally
+                If clonedProvider IsNot Nothing Then clonedProvider.Dispose()
+                clonedProvider = Nothing
+            End Try
         Catch ex As Exception
             alertsCount = -1
             ' An unreachable endpoint is not logged. Other errors are logged through a fresh

@@ -269,8 +269,8 @@ Partial Public Class GartaNiaExplorer
                         Else
                             actionHolder.Job = Job.DocumentPublishVersion
                         End If
-                        CType(actionHolder, ActionModel.DocumentVersion).DocumentIsLocked = OUItem.Locked
-                        CType(actionHolder, ActionModel.DocumentVersion).ParentFileIsLocked = OUItem.ParentFileIsLocked
+                        CType(actionHolder, ActionModel.DocumentVersion).DocumentIsLocked = item.Locked
+                        CType(actionHolder, ActionModel.DocumentVersion).ParentFileIsLocked = item.ParentFileIsLocked
                         Dim action As ActionModel.Action = New ActionModel.Action(actionHolder)
                         action.Execute()
                     End If
@@ -295,7 +295,7 @@ Partial Public Class GartaNiaExplorer
             If result = DialogResult.OK Then
                 UpdateAfterCheckIn(document)
                 If Common.MyApplication.DocumentMultipleBaseHostWithoutCreateNew IsNot Nothing AndAlso Common.MyApplication.DocumentMultipleBaseHostWithoutCreateNew.Visible Then
-                    Common.MyApplication.DocumentMultipleBaseHost.FindAndRefreshDocumentsExplorerByDocumentId(document.Id)
+                    Common.MyApplication.DocumentMultipleBaseHostWithoutCreateNew.FindAndRefreshDocumentsExplorerByDocumentId(document.Id)
                 End If
             End If
         ElseIf Not ActionModel.DocumentAction.ExistsDialogWithTheSameDocument(document.Id) Then
@@ -338,9 +338,10 @@ Partial Public Class GartaNiaExplorer
                 document = checkInForm.Document
                 UpdateAfterCheckIn(document)
                 If Common.MyApplication.DocumentMultipleBaseHostWithoutCreateNew IsNot Nothing AndAlso Common.MyApplication.DocumentMultipleBaseHostWithoutCreateNew.Visible Then
-                    Common.MyApplication.DocumentMultipleBaseHost.FindAndRefreshDocumentsExplorerByDocumentId(document.Id)
+                    Common.MyApplication.DocumentMultipleBaseHostWithoutCreateNew.FindAndRefreshDocumentsExplorerByDocumentId(document.Id)
                 End If
             End If
+            checkInForm.Dispose()
         End If
 
     End Sub

@@ -346,10 +346,13 @@ Namespace UserInterface.Forms
                     ' read, and the previous value is restored afterwards. This keeps a periodic
                     ' background read from raising the web-server-offline event.
                     DirectCast(Fundamentals.Model.Settings.SharedProvider, Fundamentals.Model.Providers.WebService.Provider).WebServerOfflineEventAllowed = False
-                    ' The setting is in minutes and the worker works in seconds, e.g. a setting of
-                    ' 2 gives 120 s, which DoWork turns into Thread.Sleep(120000).
-                    timeout_s = Fundamentals.Model.Setting.Values.GetSettingAlertSystem_ShowDesktopAlertsSleep * 60
-                    DirectCast(Fundamentals.Model.Settings.SharedProvider, Fundamentals.Model.Providers.WebService.Provider).WebServerOfflineEventAllowed = tmpWebServerOfflineEventAllowed
+                    Try
+                        ' The setting is in minutes and the worker works in seconds, e.g. a setting of
+                        ' 2 gives 120 s, which DoWork turns into Thread.Sleep(120000).
+                        timeout_s = Fundamentals.Model.Setting.Values.GetSettingAlertSystem_ShowDesktopAlertsSleep * 60
+                    Finally
+                        DirectCast(Fundamentals.Model.Settings.SharedProvider, Fundamentals.Model.Providers.WebService.Provider).WebServerOfflineEventAllowed = tmpWebServerOfflineEventAllowed
+                    End Try
                 End If
 
                 Return timeout_s
@@ -390,11 +393,12 @@ Namespace UserInterface.Forms
 
         Public Sub DesktopAlertsWorkerStart()
             ' A new worker is created only when none exists or the previous one has finished.
-            ' DoWork has no exit from its loop, so once a worker is running, later calls do
-            ' nothing.
+            ' DoWork leaves its loop only when the form is disposed, so once a worker is running,
+            ' later calls do nothing.
             If DesktopAlertsWorker Is Nothing OrElse Not DesktopAlertsWorker.IsBusy Then
                 DesktopAlertsWorker = New System.ComponentModel.BackgroundWorker()
                 DesktopAlertsWorker.WorkerReportsProgress = False
+                DesktopAlertsWorker.WorkerSupportsCancellation = True
                 DesktopAlertsWorker.RunWorkerAsync()
             End If
         End Sub
@@ -402,7 +406,7 @@ Namespace UserInterface.Forms
         Private Sub DesktopAlertsWorker_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles DesktopAlertsWorker.DoWork
             ' The first check happens 5 s after the worker starts.
             Thread.Sleep(5000)
-            While True
+            While Not DirectCast(sender, System.ComponentModel.BackgroundWorker).CancellationPending
                 ' While the window is hidden, nothing is fetched; the loop only waits one period
                 ' and checks again.
                 If Me.Visible Then
@@ -434,12 +438,15 @@ Namespace UserInterface.Forms
                 ' MyApplication.Provider. This keeps the background count from raising offline
                 ' events while leaving the shared provider's flag as it was.
                 Dim alertProvider As Fundamentals.Model.Providers.WebService.Provider = MyApplication.Provider.Clone()
-                alertProvider.WebServerOfflineEventAllowed = False
-                count = Fundamentals.Model.Alert.Alert.GetActiveDesktopAlertsCount(alertProvider)
-                If alertProvider IsNot Nothing Then
-                    alertProvider.Dispose()
-                End If
-                alertProvider = Nothing
+                Try
+                    alertProvider.WebServerOfflineEventAllowed = False
+                    count = Fundamentals.Model.Alert.Alert.GetActiveDesktopAlertsCount(alertProvider)
+                Finally
+                    If alertProvider IsNot Nothing Then
+                        alertProvider.Dispose()
+                    End If
+                    alertProvider = Nothing
+                End Try
             Catch ex As Exception
                 ' On any failure the count is 0, so DoWork skips ShowDesktopAlerts for this
                 ' period.

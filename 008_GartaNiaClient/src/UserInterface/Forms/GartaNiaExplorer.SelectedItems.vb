@@ -85,7 +85,7 @@ Partial Public Class GartaNiaExplorer
             MyApplication.DocumentMultipleBaseHostWithoutCreateNew.Visible Then
 
             Dim attachedDocumentExplorer As OUTreeExplorer
-            attachedDocumentExplorer = MyApplication.DocumentMultipleBaseHost.FindDocumentExplorerOfSelectedPropertyHandler()
+            attachedDocumentExplorer = MyApplication.DocumentMultipleBaseHostWithoutCreateNew.FindDocumentExplorerOfSelectedPropertyHandler()
             If attachedDocumentExplorer IsNot Nothing Then
                 'if explorer is nothing or we request the selected item for the given explorer without an explorer specified
                 If getAllSelectedItems OrElse (Not getAllSelectedItems AndAlso attachedDocumentExplorer Is explorer) Then
@@ -296,9 +296,9 @@ Partial Public Class GartaNiaExplorer
     ''' </summary>
     Public Function GetSelectedNodeForDebug() As NodeBase
 
-        If IsOUExplorerSelected() Then
+        If IsOUExplorerSelected() AndAlso OUItem IsNot Nothing Then
             Return OUItem.ToNodeBase
-        ElseIf IsDailyMailExplorerSelected() Then
+        ElseIf IsDailyMailExplorerSelected() AndAlso OUItem IsNot Nothing Then
             Return OUItem.ToNodeBase
         ElseIf IsHierarchyItemExplorerSelected AndAlso OUItem IsNot Nothing Then
             Return OUItem.ToNodeBase
