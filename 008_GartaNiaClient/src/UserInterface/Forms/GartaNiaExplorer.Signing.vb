@@ -121,33 +121,7 @@ Partial Public Class GartaNiaExplorer
             ' Abort additionally requires that voiding is allowed.
             SigningFunctionsAbortButtonItem.Enabled = envelope IsNot Nothing AndAlso SigningHelper.VoidEnvelope_IsAllowed(envelope) AndAlso envelope.MainDocumentHasPermissionDocumentView AndAlso envelope.MainDocumentParentFileHasPermissionFileView
             SigningFunctionsActivitiesButtonItem.Enabled = envelope IsNot Nothing AndAlso envelope.MainDocumentHasPermissionDocumentView AndAlso envelope.MainDocumentParentFileHasPermissionFileView
-            ' The button starts disabled. Only the two status branches below enable it, each with
-            ' its own caption and image.
-            SigningFunctionsReactivateButtonItem.Enabled = False
-            If envelope IsNot Nothing AndAlso envelope.MainDocumentHasPermissionDocumentView AndAlso envelope.MainDocumentParentFileHasPermissionFileView Then
-                ' The same button is reused. For an aborted, expired envelope it reactivates. The
-                ' text and image change, so the ribbon panel layout is recalculated.
-                If envelope.Status = EnvelopeStatus.EXPIRED AndAlso envelope.SubStatus = EnvelopeSubStatus.ABORTED Then
-                    SigningFunctionsReactivateButtonItem.Enabled = True
-                    SigningFunctionsReactivateButtonItem.Text = GetLabel("@Sign_Reactivate")
-                    SigningFunctionsReactivateButtonItem.Tooltip = SigningFunctionsReactivateButtonItem.Text
-                    SigningFunctionsReactivateButtonItem.ButtonDescription = GetLabel("@Sign_ReactivateEnvelope")
-                    SigningFunctionsReactivateButtonItem.Image = My.Resources.ReactivateSigning_32x32
-                    SigningFunctionsReactivateButtonItem.Stretch = True
-                    RecalcRibbonPanel(SigningRibbonPanel, SigningMainRibbonBar, False, True, True)
-                End If
-                ' For an envelope still waiting or activated, the button extends the deadline
-                ' instead, again with a layout recalculation.
-                If envelope.Status = EnvelopeStatus.WAITING_FOR_SIGNATURE OrElse envelope.Status = EnvelopeStatus.ACTIVATED Then
-                    SigningFunctionsReactivateButtonItem.Enabled = True
-                    SigningFunctionsReactivateButtonItem.Text = GetLabel("@Sign_ExtendDeadlineLabel")
-                    SigningFunctionsReactivateButtonItem.Tooltip = SigningFunctionsReactivateButtonItem.Text
-                    SigningFunctionsReactivateButtonItem.ButtonDescription = GetLabel("@Sign_ExtendExpirationDate")
-                    SigningFunctionsReactivateButtonItem.Image = My.Resources.ExtendDeadline_32x32
-                    SigningFunctionsReactivateButtonItem.Stretch = True
-                    RecalcRibbonPanel(SigningRibbonPanel, SigningMainRibbonBar, False, True, True)
-                End If
-            End If
+            SigningExplorer_CheckReactivateButton(envelope)
         End If
     End Sub
 
@@ -190,8 +164,12 @@ Partial Public Class GartaNiaExplorer
     End Sub
 
     Private Sub SigningExplorer_CheckReactivateButton(envelope As Envelope)
+        ' The button starts disabled. Only the two status branches below enable it, each with
+        ' its own caption and image.
         SigningFunctionsReactivateButtonItem.Enabled = False
         If envelope IsNot Nothing AndAlso envelope.MainDocumentHasPermissionDocumentView AndAlso envelope.MainDocumentParentFileHasPermissionFileView Then
+            ' The same button is reused. For an aborted, expired envelope it reactivates. The
+            ' text and image change, so the ribbon panel layout is recalculated.
             If envelope.Status = EnvelopeStatus.EXPIRED AndAlso envelope.SubStatus = EnvelopeSubStatus.ABORTED Then
                 SigningFunctionsReactivateButtonItem.Enabled = True
                 SigningFunctionsReactivateButtonItem.Text = GetLabel("@Sign_Reactivate")
@@ -201,6 +179,8 @@ Partial Public Class GartaNiaExplorer
                 SigningFunctionsReactivateButtonItem.Stretch = True
                 RecalcRibbonPanel(SigningRibbonPanel, SigningMainRibbonBar, False, True, True)
             End If
+            ' For an envelope still waiting or activated, the button extends the deadline
+            ' instead, again with a layout recalculation.
             If envelope.Status = EnvelopeStatus.WAITING_FOR_SIGNATURE OrElse envelope.Status = EnvelopeStatus.ACTIVATED Then
                 SigningFunctionsReactivateButtonItem.Enabled = True
                 SigningFunctionsReactivateButtonItem.Text = GetLabel("@Sign_ExtendDeadlineLabel")
