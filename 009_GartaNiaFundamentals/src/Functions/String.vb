@@ -391,11 +391,11 @@ Namespace Functions
                 directoryName = GetDirectoryName(filePath)
             End If
 
-            If directoryName.EndsWith("\") = False Then
+            If Not String.IsNullOrEmpty(directoryName) AndAlso directoryName.EndsWith("\") = False Then
                 directoryName = directoryName + "\"
             End If
             Dim fileName As String = System.IO.Path.GetFileName(filePath)
-            If Not String.IsNullOrEmpty(directoryName) AndAlso Not String.IsNullOrEmpty(fileName) Then
+            If Not String.IsNullOrEmpty(fileName) Then
                 If (directoryName + fileName).Length < MAX_PATH_LENGTH Then
                     Return directoryName + fileName
                 Else
@@ -483,8 +483,9 @@ Namespace Functions
         End Function
         ''' <summary>
         ''' Removes hexadecimal character references first, then raw characters, for the same code
-        ''' ranges. Tab, LF and CR are kept. Only uppercase hex digits and the exact digit counts in
-        ''' the patterns are matched. Nothing or empty input returns "", not Nothing.
+        ''' ranges, except that a raw surrogate goes only when it is unpaired. Tab, LF and CR are
+        ''' kept. Only uppercase hex digits and the exact digit counts in the patterns are matched.
+        ''' Nothing or empty input returns "", not Nothing.
         ''' </summary>
         Public Shared Function ReplaceIllegalXMLChars(ByVal inputString As String, ByVal replaceTo As String) As String
             If String.IsNullOrEmpty(inputString) Then
@@ -497,12 +498,13 @@ Namespace Functions
             inputString = System.Text.RegularExpressions.Regex.Replace(inputString, "&#x1([0-9A-F]{1});", replaceTo)
             inputString = System.Text.RegularExpressions.Regex.Replace(inputString, "&#xD([8-9]{1}[0-9]{1}[0-9]{1});", replaceTo)
             inputString = System.Text.RegularExpressions.Regex.Replace(inputString, "&#xFFF([E-F]{1});", replaceTo)
+            inputString = System.Text.RegularExpressions.Regex.Replace(inputString, "[\uD800-\uDBFF](?![\uDC00-\uDFFF])|(?<![\uD800-\uDBFF])[\uDC00-\uDFFF]", replaceTo)
             Dim tempInputString() As Char = inputString.ToCharArray()
             For Each c As Char In tempInputString
                 Dim intC As Integer = System.Convert.ToInt32(c)
                 ' Replace removes every occurrence at the first hit, so later copies of the same
                 ' character find nothing to replace.
-                If (intC >= &H0 AndAlso intC <= &H8) OrElse (intC >= &HB AndAlso intC <= &HC) OrElse (intC >= &HE AndAlso intC <= &H1F) OrElse (intC >= &HD800 AndAlso intC <= &HD999) OrElse (intC >= &HFFFE AndAlso intC <= &HFFFF) Then
+                If (intC >= &H0 AndAlso intC <= &H8) OrElse (intC >= &HB AndAlso intC <= &HC) OrElse (intC >= &HE AndAlso intC <= &H1F) OrElse (intC >= &HFFFE AndAlso intC <= &HFFFF) Then
                     inputString = inputString.Replace(c, replaceTo)
                 End If
             Next
@@ -727,9 +729,9 @@ Namespace Functions
                     If String.IsNullOrEmpty(responseParts(0).Trim) OrElse responseParts(0) = "Empty GartaNiaObject" Then
                         mainResponse = Nothing
                         additionalInfo = String.Empty
-                        Return
+                    Else
+                        mainResponse = New Fundamentals.Model.Providers.WebService.Provider.Response(responseParts(0))
                     End If
-                    mainResponse = New Fundamentals.Model.Providers.WebService.Provider.Response(responseParts(0))
                 End If
 
                 If responseParts.Length > 1 AndAlso String.IsNullOrEmpty(responseParts(1).Trim) = False Then
