@@ -98,8 +98,8 @@ Public NotInheritable Class Web
 
 		Dim p As String = path.Trim()
 		' Any run of leading "~" and "/" characters is removed; "~//docs/a" becomes "docs/a".
-		p = p.TrimStart("~"c, "/"c)
 		p = p.Replace("\"c, "/"c)
+		p = p.TrimStart("~"c, "/"c)
 
 		Return p
 	End Function
@@ -129,7 +129,7 @@ Public NotInheritable Class Web
 		If Not String.IsNullOrEmpty(basePath) Then
 			' Trimming both ends makes "NOTES", "/NOTES/" and "NOTES/" all give "/NOTES".
 			Dim tmp As String = basePath.Trim("/"c)
-			bp = "/" & tmp
+			If tmp.Length > 0 Then bp = "/" & tmp
 		End If
 
 		Return scheme & "://" & host & bp & absolutePath
