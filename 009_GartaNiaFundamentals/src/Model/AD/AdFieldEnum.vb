@@ -66,7 +66,7 @@ Namespace Model.AD
         Public Const OtherMobile As String = "OtherMobile"
         Public Const OtherPager As String = "OtherPager"
         Public Const ObjectSid As String = "objectSid"
-        Public Const Comment As String = "Info"
+        Public Const Comment As String = "comment"
         Public Const CountryCode As String = "countryCode"
         Public Const EmployeeID As String = "employeeID"
         Public Const PersonalTitle As String = "personalTitle"
