@@ -246,7 +246,7 @@ Namespace Model.AD
             AdMapping.Add(Create(provider, "Title", "tblUser.Title"))
             AdMapping.Add(Create(provider, "distinguishedName", "tblUser.DistinguishedName"))
 
-            Return Nothing
+            Return AdMapping
         End Function
 
     End Class
@@ -267,7 +267,7 @@ Namespace Model.AD
         End Function
 
         Public Overloads Function GetHashCode(ByVal obj As AdMappingItem) As Integer Implements IEqualityComparer(Of AdMappingItem).GetHashCode
-            Return obj.AdField.GetHashCode()
+            Return obj.AdField.ToLower.GetHashCode()
         End Function
     End Class
 End Namespace
