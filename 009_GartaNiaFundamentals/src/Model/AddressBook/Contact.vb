@@ -1526,6 +1526,9 @@ Namespace Model.AddressBook
                     If currentElement.Attributes("companyName") IsNot Nothing Then
                         CType(contact, Person).CompanyName = SerializableObject.GetString(currentElement, "companyName").Trim()
                     End If
+                    If currentElement.Attributes("companyPrimaryAddress") IsNot Nothing Then
+                        CType(contact, Person).CompanyPrimaryAddress = SerializableObject.GetString(currentElement, "companyPrimaryAddress").Trim()
+                    End If
 
                     CType(contact, Person).Position = SerializableObject.GetString(currentElement, "position")
                 Case TableId.Company
@@ -1573,6 +1576,9 @@ Namespace Model.AddressBook
             If currentElement.Attributes("hasShortcut") IsNot Nothing Then
                 contact.HasShortcut = SerializableObject.GetBoolean(currentElement, "hasShortcut")
             End If
+            If currentElement.Attributes("hasChildren") IsNot Nothing Then
+                contact.HasChildren = SerializableObject.GetBoolean(currentElement, "hasChildren")
+            End If
 
             If currentElement.Attributes("isPrimary") IsNot Nothing Then
                 contact.IsPrimary = SerializableObject.GetBoolean(currentElement, "isPrimary")
@@ -1590,6 +1596,12 @@ Namespace Model.AddressBook
                 contact.Language = SerializableObject.GetInteger(currentElement, "language")
             Else
                 contact.Language = -1
+            End If
+            If currentElement.Attributes("mobilePhoneString") IsNot Nothing Then
+                contact.MobilePhoneString = SerializableObject.GetString(currentElement, "mobilePhoneString")
+            End If
+            If currentElement.Attributes("primaryEmailString") IsNot Nothing Then
+                contact.PrimaryEmailString = SerializableObject.GetString(currentElement, "primaryEmailString")
             End If
             Return contact
         End Function
@@ -3124,7 +3136,7 @@ Namespace Model.AddressBook
             Dim IsValidUri As Boolean = True
 
             Try
-                If prUriString.IndexOf("http://") = -1 Then prUriString = "http://" + prUriString
+                If prUriString.IndexOf("http://") = -1 AndAlso prUriString.IndexOf("https://") = -1 Then prUriString = "http://" + prUriString
                 ' Validity means the Uri constructor did not throw. Malformed input raises
                 ' UriFormatException, which is caught below and gives False.
                 IsValidUri = New System.Uri(prUriString) IsNot Nothing
