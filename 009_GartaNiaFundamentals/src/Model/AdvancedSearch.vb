@@ -109,7 +109,8 @@ Public Class AdvancedSearch : Inherits GartaNiaObject
                 List.Add(AtLeastOneQuery)
             End If
             If WithoutWordsQuery.Length > 0 Then
-                List.Add(WithoutWordsQuery)
+                ' With no earlier part, the leading " AND " is dropped so the query starts with NOT.
+                List.Add(If(List.Count > 0, WithoutWordsQuery, WithoutWordsQuery.Substring(5)))
             End If
             ' Parts are joined in a fixed order with single spaces and empty parts are dropped.
             ' AllWords "a b" plus AtLeastOne "c d" gives "a AND b c OR d".
