@@ -174,7 +174,7 @@ Namespace Model.Agenda
         .AgendaItemId = Fundamentals.SerializableObject.GetInteger(currentElement, "agendaItemId")
         .DocumentId = Fundamentals.SerializableObject.GetInteger(currentElement, "documentId")
         .Title = Fundamentals.SerializableObject.GetString(currentElement, "title")
-        .Extension = Fundamentals.SerializableObject.GetString(currentElement, "Extension")
+        .Extension = Fundamentals.SerializableObject.GetString(currentElement, "extension")
         .DocumentFullPath = Fundamentals.SerializableObject.GetString(currentElement, "documentFullPath")
         .DocumentNumber = Fundamentals.SerializableObject.GetString(currentElement, "documentNumber")
         .Description = Fundamentals.SerializableObject.GetString(currentElement, "description")
