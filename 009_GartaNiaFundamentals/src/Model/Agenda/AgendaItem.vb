@@ -159,9 +159,12 @@ Namespace Model.Agenda
 							' disposed right after, so the item's own provider is not used for the
 							' request.
 							Dim _provider As Providers.WebService.Provider = DirectCast(Provider, Providers.WebService.Provider).Clone
-							_Committee = Agenda.Committee.LoadById(_provider, CommitteeId)
-							If _provider IsNot Nothing Then _provider.Dispose()
-							_provider = Nothing
+							Try
+								_Committee = Agenda.Committee.LoadById(_provider, CommitteeId)
+							Finally
+								If _provider IsNot Nothing Then _provider.Dispose()
+								_provider = Nothing
+							End Try
 						Else
 							_Committee = Agenda.Committee.LoadById(Provider, CommitteeId)
 						End If
@@ -212,9 +215,12 @@ Namespace Model.Agenda
 					If loadIfNotLoaded Then
 						If TypeOf Provider Is Providers.WebService.Provider Then
 							Dim _provider As Providers.WebService.Provider = DirectCast(Provider, Providers.WebService.Provider).Clone
-							_Meeting = AgendaMeeting.LoadById(_provider, MeetingId, False)
-							If _provider IsNot Nothing Then _provider.Dispose()
-							_provider = Nothing
+							Try
+								_Meeting = AgendaMeeting.LoadById(_provider, MeetingId, False)
+							Finally
+								If _provider IsNot Nothing Then _provider.Dispose()
+								_provider = Nothing
+							End Try
 						Else
 							_Meeting = AgendaMeeting.LoadById(Provider, MeetingId, False)
 						End If
