@@ -400,7 +400,7 @@ Namespace Model.Agenda
                 .LockedType = GetInteger(currentElement, "lockedType")
 
                 .Title = GetString(currentElement, "title")
-                .Extension = GetString(currentElement, "Extension")
+                .Extension = GetString(currentElement, "extension")
 
                 If (currentElement.Attributes("documentFullPath") IsNot Nothing) Then
                     .DocumentFullPath = GetString(currentElement, "documentFullPath")
