@@ -53,9 +53,9 @@ Namespace Model.Agenda
             _MembersList = AgendaMeetingMember.LoadByMeetingId(Provider, AgendaMeetingId)
           End If
         End If
-        ' Once a call with loadIfNotLoaded False has cached this empty list, later calls with True
-        ' see a non-Nothing field and return it without loading. The getter never returns Nothing.
-        If _MembersList Is Nothing Then _MembersList = New GartaNiaObjectList(Of AgendaMeetingMember)
+        ' When nothing is loaded and no load is asked, a new empty list is returned without being
+        ' cached, so a later call with True still loads. The getter never returns Nothing.
+        If _MembersList Is Nothing Then Return New GartaNiaObjectList(Of AgendaMeetingMember)
         Return _MembersList
       End Get
       Set(value As GartaNiaObjectList(Of AgendaMeetingMember))
