@@ -321,7 +321,7 @@ Public Class AgendaMergeFieldExtractor
 			If agendaType = AgendaItemType.Agenda Then
 				fileName = committee.ExternalAgendaLabel + " " + "-" + " " + committee.Name + " " + externalDate
 			ElseIf agendaType = AgendaItemType.Appendix Then
-				fileName = committee.ExternalAgendaLabel + " " + "-" + " " + committee.Name + " " + externalDate
+				fileName = committee.ExternalAgendaSupplementLabel + " " + "-" + " " + committee.Name + " " + externalDate
 			ElseIf agendaType = AgendaItemType.Minutes Then
 				fileName = committee.ExternalMinutesLabel + " " + "-" + " " + committee.Name + " " + externalDate
 			End If
