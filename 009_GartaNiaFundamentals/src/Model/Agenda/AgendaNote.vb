@@ -120,6 +120,8 @@ Namespace Model.Agenda
       End Get
       Set(value As String)
         _SharedWithString = value
+        _SharedWith = New List(Of Integer)
+        _SharedWithUsers = New GartaNiaObjectList(Of Users.User)
         ' Parses the string right away to check it. If any entry is not an integer, the string is
         ' cleared instead of being stored. Parsing only runs while the cached id list is empty.
         Try
