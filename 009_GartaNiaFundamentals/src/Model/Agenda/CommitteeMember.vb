@@ -228,8 +228,8 @@ Namespace Model.Agenda
 
         ''' <summary>
         ''' Decides whether this member gets mail when a document of the given type is published.
-        ''' All covers agenda, appendix and minutes. AllAgendas_NoAppendix_NoMinutes is tested for
-        ''' AgendaAgenda and AgendaAppendix only.
+        ''' All covers agenda, appendix and minutes. AllAgendas_NoAppendix_NoMinutes covers
+        ''' AgendaAgenda only.
         ''' </summary>
         Public Function IsSendEmailNotificationOnPublish(generateType As Enums.NodeType) As Boolean
 
@@ -240,8 +240,7 @@ Namespace Model.Agenda
                     result = (Me.EmailNotification = Enums.AgendaMemberEmailNotification.All OrElse
                         Me.EmailNotification = Enums.AgendaMemberEmailNotification.AllAgendas_NoAppendix_NoMinutes)
                 Case Enums.NodeType.AgendaAppendix
-                    result = (Me.EmailNotification = Enums.AgendaMemberEmailNotification.All OrElse
-                        Me.EmailNotification = Enums.AgendaMemberEmailNotification.AllAgendas_NoAppendix_NoMinutes)
+                    result = (Me.EmailNotification = Enums.AgendaMemberEmailNotification.All)
                 Case Enums.NodeType.AgendaMinutes
                     result = (Me.EmailNotification = Enums.AgendaMemberEmailNotification.All)
             End Select
