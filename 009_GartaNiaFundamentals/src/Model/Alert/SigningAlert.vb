@@ -464,9 +464,9 @@ Namespace Model.Alert
                     End If
                 Else
                     If String.IsNullOrEmpty(Me.Details) Then
-                        message = Label.GetLabel("@SignAlert_RejectFillOutForm1'", Me.SignerFullName, Me.DocumentTitle)
+                        message = Label.GetLabel("@SignAlert_RejectFillOutForm1", Me.SignerFullName, Me.DocumentTitle)
                     Else
-                        message = Label.GetLabel("@SignAlert_@SignAlert_RejectFillOutFormReason2", Me.SignerFullName, Me.DocumentTitle, Me.Details)
+                        message = Label.GetLabel("@SignAlert_RejectFillOutFormReason2", Me.SignerFullName, Me.DocumentTitle, Me.Details)
                     End If
                 End If
             Else
@@ -729,10 +729,8 @@ Namespace Model.Alert
         ''' <summary>
         ''' Fills CaseName, ParentFileIdOfMainDocument and SignersList on the alert from the first
         ''' envelope document's parent file and the envelope's signers. Every non-NoErrors outcome
-        ''' is logged in Finally. The handlers take the result ByRef and reset it to NoErrors. So
-        ''' early Returns inside Try still return their own code, because the value is taken before
-        ''' Finally runs. Paths that reach the last Return (a caught exception, or a signer with
-        ''' missing name or email) return NoErrors.
+        ''' is logged in Finally. The handlers take the result ByRef and reset it to NoErrors, so
+        ''' they are given a copy and every path returns its own code.
         ''' </summary>
         Public Shared Function FillInfoAboutParentFileOfMainDocument(provider As Provider, ByRef alert As SigningAlert,
                                                             envelope As Fundamentals.Model.Signing.Envelope,
@@ -765,7 +763,7 @@ Namespace Model.Alert
                     errorMessage = "FillInfoAboutParentFileOfMainDocument - ModelDocument is Nothing"
                     Return resultOfMethod
                 ElseIf (docModel.FileId <= 0) Then
-                    resultOfMethod = ResultOfCurrentMethod.ModelDocumentIsNull
+                    resultOfMethod = ResultOfCurrentMethod.ModelDocumentWrongFileId
                     errorMessage = String.Format("FillInfoAboutParentFileOfMainDocument - ModelDocument.FileId = {0}", docModel.FileId.ToString())
                     Return resultOfMethod
                 End If
@@ -829,15 +827,16 @@ Namespace Model.Alert
                 ' logged here.
                 If resultOfMethod <> ResultOfCurrentMethod.NoErrors Then
                     errorMessage = "Method FileRollout_ProcessOfRollout: " & vbCrLf & errorMessage
+                    Dim loggedResult As ResultOfCurrentMethod = resultOfMethod
 
                     If resultOfMethod = ResultOfCurrentMethod.UnhandledException Then
                         ' Only the exception path goes to HandleError, which writes to the log
                         ' with an envelope dump. Every other code goes to HandleResult with
                         ' needWriteToDB False, so it reaches only the track file, and only while
                         ' the debug file exists.
-                        AlertCreatorProcess_HandleError(provider, envelope, resultOfMethod, errorMessage, exceptionType)
+                        AlertCreatorProcess_HandleError(provider, envelope, loggedResult, errorMessage, exceptionType)
                     Else
-                        AlertCreatorProcess_HandleResult(provider, envelope, resultOfMethod, errorMessage, needWriteToDB:=False, exceptionType:=exceptionType)
+                        AlertCreatorProcess_HandleResult(provider, envelope, loggedResult, errorMessage, needWriteToDB:=False, exceptionType:=exceptionType)
                     End If
                 End If
             End Try
