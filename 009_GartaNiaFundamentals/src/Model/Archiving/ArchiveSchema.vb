@@ -875,7 +875,7 @@ Namespace Model.Archiving
             root.SetAttribute("xmlns", "http://www.sa.dk/xmlns/siard/1.0/" & version & "/" & tableName & ".xsd")
             root.SetAttribute("xmlns:xsi", "http://www.w3.org/2001/XMLSchema-instance")
 
-            Dim schemaName = tableName.Replace("table", "schema")
+            Dim schemaName = version
 
             Dim attr As System.Xml.XmlAttribute = doc.CreateAttribute("xsi", "schemaLocation", "http://www.w3.org/2001/XMLSchema-instance")
             ' xsi:schemaLocation needs a namespace and a location separated by one space. The
