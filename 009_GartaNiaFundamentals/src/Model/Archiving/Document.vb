@@ -186,7 +186,7 @@ Namespace Model.Archiving
 #End Region
 #Region "Property AutomaticDiscardingDate"
     <Archivable()>
-    <ArchivableColumnProperties("AutomaticDiscardingDate", "c20", "DATE", "datetime", "", True, "Automatic discarding code", "")>
+    <ArchivableColumnProperties("AutomaticDiscardingDate", "c20", "DATE", "datetime", "", True, "Automatic discarding date", "")>
     Public Property AutomaticDiscardingDate As Date
 #End Region
 #Region "Property IdentityCPR"
