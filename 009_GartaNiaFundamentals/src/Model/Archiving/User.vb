@@ -47,7 +47,7 @@ Public Class User
 
     Public Const DepartmentMaxLength As Integer = 30
     <Archivable()>
-    <ArchivableColumnProperties("Department", "c9", "NATIONAL CHARACTER VARYING(30)", "nvarchar(100)", "", True, "User department", "")>
+    <ArchivableColumnProperties("Department", "c9", "NATIONAL CHARACTER VARYING(30)", "nvarchar(30)", "", True, "User department", "")>
     Public Property Department As String
 
     Public Const CompanyMaxLength As Integer = 30
