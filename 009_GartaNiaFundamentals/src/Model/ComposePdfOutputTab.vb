@@ -330,11 +330,14 @@ Namespace Model
         ''' </returns>
         Public Shadows Function Save() As Integer
 
-            ' The id is replaced by whatever the provider returns. The shared Save documents 0 on
-            ' failure, which would make this object count as new again.
-            Me.ComposePdfOutputTabId = Provider.ComposePdfOutputTab.Save(Me)
+            ' The id is replaced by what the provider returns, unless that is 0, which the shared
+            ' Save documents on failure; the existing id is then kept.
+            Dim savedId As Integer = Provider.ComposePdfOutputTab.Save(Me)
+            If savedId <> 0 Then
+                Me.ComposePdfOutputTabId = savedId
+            End If
 
-            Return Me.ComposePdfOutputTabId
+            Return savedId
         End Function
 
         ''' <summary>
