@@ -239,6 +239,7 @@ Namespace Model.Configuration
                 New WebHookServiceConfiguration(provider),
                 New EmailDispatcherConfiguration(provider),
                 New CVRServiceConfiguration(provider),
+                New VacationServiceConfiguration(provider),
                 New ngDPServiceConfiguration(provider),
                 New EntraIdSyncConfiguration(provider)}
         End Function
