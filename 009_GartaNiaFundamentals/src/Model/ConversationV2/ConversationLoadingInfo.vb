@@ -17,9 +17,9 @@ Public Class ConversationLoadingInfo
         MyBase.New()
     End Sub
 
-    Public Shared Function Create(provider As Provider) As Conversation
+    Public Shared Function Create(provider As Provider) As ConversationLoadingInfo
         If provider Is Nothing Then Throw New ArgumentNullException("provider")
-        Return New Conversation(provider)
+        Return New ConversationLoadingInfo(provider)
     End Function
 
 #End Region 'Constructor And Create Method
