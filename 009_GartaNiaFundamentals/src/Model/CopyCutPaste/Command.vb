@@ -98,11 +98,11 @@ Namespace Model.CopyCutPaste
     End Function
 
     ''' <summary>
-    ''' Uses All, so this is True only when every item is a Document, DocumentShortcut or Media with
-    ''' a loaded Document that has attachments. Video items always make it False.
+    ''' Uses Any, so this is True when at least one item is a Document, DocumentShortcut or Media with
+    ''' a loaded Document that has attachments. Video items never count.
     ''' </summary>
     Public Shared Function HasAtLeastOneAttach(ByVal objectIdentList As GartaNiaObjectList(Of ObjectIdent)) As Boolean
-      Return objectIdentList.All(Function(n)
+      Return objectIdentList.Any(Function(n)
                                    If n.Type = Enums.NodeType.Document OrElse n.Type = Enums.NodeType.DocumentShortcut OrElse n.Type = Enums.NodeType.Media Then
                                      If n.Document IsNot Nothing Then
                                        Return n.Document.AttachmentCount > 0
