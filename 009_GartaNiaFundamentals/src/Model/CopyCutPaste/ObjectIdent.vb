@@ -80,10 +80,12 @@ Namespace Model.CopyCutPaste
       SetAttribute(instanceElement, "documentKey", DocumentKey)
       SetAttribute(instanceElement, "attachmentCount", AttachmentCount)
       SetAttribute(instanceElement, "isAllowCopyMove", IsAllowCopyMove)
-      ' isAgendaItem is written only when a Document is loaded. It is derived from AgendaItemId,
-      ' e.g. 12 gives True and 0 gives False.
+      ' isAgendaItem is derived from AgendaItemId when a Document is loaded, e.g. 12 gives True
+      ' and 0 gives False. Otherwise it is written from IsAgendaItem when that is set.
       If Document IsNot Nothing Then
         SetAttribute(instanceElement, "isAgendaItem", Document.AgendaItemId > 0)
+      ElseIf IsAgendaItem Then
+        SetAttribute(instanceElement, "isAgendaItem", IsAgendaItem)
       End If
       Return instanceElement
     End Function
