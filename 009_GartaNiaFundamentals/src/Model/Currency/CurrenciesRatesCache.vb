@@ -63,6 +63,7 @@ Namespace Model.Currency
     Private _AllCurrenciesRatesList As List(Of PseudoTuple(Of Integer, String, Decimal)) = Nothing
     Public ReadOnly Property AllCurrenciesRatesList() As List(Of PseudoTuple(Of Integer, String, Decimal))
       Get
+        SyncLock _lock
         CheckClearCache()
 
         If _AllCurrenciesRatesList Is Nothing Then
@@ -77,10 +78,12 @@ Namespace Model.Currency
             Dim ws As Model.Providers.WebService.Provider
             ws = CType(Me.Provider, Model.Providers.WebService.Provider).Clone()
 
-            allCurrencies = Currency.LoadAll(ws)
-
-            If Not ws Is Nothing Then ws.Dispose()
-            ws = Nothing
+            Try
+              allCurrencies = Currency.LoadAll(ws)
+            Finally
+              If Not ws Is Nothing Then ws.Dispose()
+              ws = Nothing
+            End Try
           Else
             allCurrencies = Currency.LoadAll(Me.Provider)
           End If
@@ -89,10 +92,12 @@ Namespace Model.Currency
             Dim ws As Model.Providers.WebService.Provider
             ws = CType(Me.Provider, Model.Providers.WebService.Provider).Clone()
 
-            allCurrenciesRates = CurrencyRate.LoadByDate(ws, Date.Now)
-
-            If Not ws Is Nothing Then ws.Dispose()
-            ws = Nothing
+            Try
+              allCurrenciesRates = CurrencyRate.LoadByDate(ws, Date.Now)
+            Finally
+              If Not ws Is Nothing Then ws.Dispose()
+              ws = Nothing
+            End Try
           Else
             allCurrenciesRates = CurrencyRate.LoadByDate(Me.Provider, Date.Now)
           End If
@@ -137,6 +142,7 @@ Namespace Model.Currency
         End If
 
         Return _AllCurrenciesRatesList
+        End SyncLock
       End Get
     End Property
 
