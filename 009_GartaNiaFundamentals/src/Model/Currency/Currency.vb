@@ -994,6 +994,7 @@ Namespace Model.Currency
         webProvider = CType(provider, Model.Providers.WebService.Provider).Clone()
       End If
 
+      Try
       ' An empty list counts as not loaded, so when there are no rates for today every call
       ' queries the provider again.
       If ((CurrencyCache Is Nothing) OrElse (CurrencyCache.Count = 0)) Then
@@ -1018,8 +1019,10 @@ Namespace Model.Currency
         End If
       End If
 
-      If (Not webProvider Is Nothing) Then webProvider.Dispose()
-      webProvider = Nothing
+      Finally
+        If (Not webProvider Is Nothing) Then webProvider.Dispose()
+        webProvider = Nothing
+      End Try
 
       Return (CurrencyCache.FirstOrDefault(Function(ByVal x As CurrencyRate) x.CurrencyId = currencyId))
     End Function
