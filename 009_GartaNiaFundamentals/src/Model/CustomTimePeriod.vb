@@ -367,9 +367,12 @@ Public Class CustomTimePeriod
             tmpProvider = provider
         End If
         Dim returnObject As GartaNiaObjectList(Of CustomTimePeriod) = Nothing
-        If (tmpProvider IsNot Nothing) Then returnObject = tmpProvider.CustomTimePeriod.LoadAll(loadOnlyEnabledItems)
-        If (tmpProvider IsNot Nothing) Then tmpProvider.Dispose()
-        tmpProvider = Nothing
+        Try
+            If (tmpProvider IsNot Nothing) Then returnObject = tmpProvider.CustomTimePeriod.LoadAll(loadOnlyEnabledItems)
+        Finally
+            If (tmpProvider IsNot Nothing) AndAlso (tmpProvider IsNot provider) Then tmpProvider.Dispose()
+            tmpProvider = Nothing
+        End Try
         Return returnObject
     End Function
 
@@ -504,10 +507,10 @@ Public Class CustomTimePeriod
                     resultDate = today.AddDays(-1)
                 Case TimePeriodConstant.ThisWeekFirstDay
                     ' Weeks run Monday to Sunday, and DayOfWeek counts Sunday as 0. For a
-                    ' Wednesday (3) this adds -3 + 1 = -2 days, giving Monday.
-                    resultDate = today.AddDays((0 - CInt(today.DayOfWeek)) + 1)
+                    ' Wednesday (3) this goes back (3 + 6) Mod 7 = 2 days, giving Monday.
+                    resultDate = today.AddDays(0 - ((CInt(today.DayOfWeek) + 6) Mod 7))
                 Case TimePeriodConstant.ThisWeekLastDay
-                    resultDate = today.AddDays((0 - CInt(today.DayOfWeek)) + 1).AddDays(6)
+                    resultDate = today.AddDays(0 - ((CInt(today.DayOfWeek) + 6) Mod 7)).AddDays(6)
                 Case TimePeriodConstant.ThisMonthFirstDay
                     resultDate = today.AddDays((0 - today.Day) + 1)
                 Case TimePeriodConstant.ThisMonthLastDay
@@ -521,13 +524,13 @@ Public Class CustomTimePeriod
                 Case TimePeriodConstant.ThisYearLastDay
                     resultDate = today.AddDays((0 - today.Day) + 1).AddMonths((0 - today.Month) + 1).AddMonths(12).AddDays(-1)
                 Case TimePeriodConstant.LastWeekFirstDay
-                    ' This gives Monday of the previous week. For a Wednesday that is -3 - 6 = -9
+                    ' This gives Monday of the previous week. For a Wednesday that is -2 - 7 = -9
                     ' days.
-                    resultDate = today.AddDays((0 - CInt(today.DayOfWeek)) - 6)
+                    resultDate = today.AddDays((0 - ((CInt(today.DayOfWeek) + 6) Mod 7)) - 7)
                 Case TimePeriodConstant.LastWeekLastDay
-                    ' Subtracting DayOfWeek lands on the Sunday before the current week. For a
-                    ' Wednesday that is 3 days back.
-                    resultDate = today.AddDays(0 - CInt(today.DayOfWeek))
+                    ' One day before this week's Monday lands on the Sunday before the current
+                    ' week. For a Wednesday that is 3 days back.
+                    resultDate = today.AddDays((0 - ((CInt(today.DayOfWeek) + 6) Mod 7)) - 1)
                 Case TimePeriodConstant.LastMonthFirstDay
                     resultDate = today.AddDays((0 - today.Day) + 1).AddMonths(-1)
                 Case TimePeriodConstant.LastMonthLastDay
