@@ -216,10 +216,15 @@ Namespace Model.DatabaseConnection
 		''' </summary>
 		Public ReadOnly Property ConnectionString() As String
 			Get
-				' Values are placed as they are into semicolon-separated key=value pairs. For
-				' example, Server "srv", User "u", Password "p" and Database "db" give "data
-				' source=srv;User id=u;password=p;initial catalog=db".
-				Return String.Format("data source={0};User id={1};password={2};initial catalog={3}", Server, User, Password, Me.Database)
+				' Values are quoted as needed into semicolon-separated key=value pairs. For
+				' example, Server "srv", User "u", Password "p" and Database "db" give "Data
+				' Source=srv;Initial Catalog=db;User ID=u;Password=p".
+				Dim builder As New System.Data.SqlClient.SqlConnectionStringBuilder()
+				builder.DataSource = If(Server, String.Empty)
+				builder.UserID = If(User, String.Empty)
+				builder.Password = If(Password, String.Empty)
+				builder.InitialCatalog = If(Me.Database, String.Empty)
+				Return builder.ConnectionString
 			End Get
 		End Property
 
