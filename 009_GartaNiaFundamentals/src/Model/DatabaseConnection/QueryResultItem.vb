@@ -150,7 +150,7 @@ Namespace Model.DatabaseConnection
         Public Function GetQueryResultItemWithoutKeyColumnAndHeaders() As QueryResultItem
             Dim tmp As QueryResultItem = QueryResultItem.Create(Me.Provider)
             tmp.Values = New List(Of List(Of String))
-            Dim keyColumnIndex As Integer = 0
+            Dim keyColumnIndex As Integer = -1
             For i As Integer = 0 To Me.Values.Count - 1
                 Dim newRow As New List(Of String)
                 ' Row 0 is walked only to find the key column. Its list is built but never added.
