@@ -758,7 +758,7 @@ Namespace Model.Designer
                 For Each item As RelatedToValue In value
                     result = result & item.ToString() & ListDelimiter
                 Next
-                Return result.TrimEnd(ListDelimiter.ToCharArray())
+                Return If(result.EndsWith(ListDelimiter, StringComparison.Ordinal), result.Substring(0, result.Length - ListDelimiter.Length), result)
             End Function
 
             Public Shared Function ConvertStringToRelatedToValueList(value As String) As GartaNiaObjectList(Of RelatedToValue)
