@@ -451,12 +451,6 @@ Namespace Model.Designer
         End Function
 
         Public Shared Function GetFieldByParentName(ByVal provider As Provider, customFields As GartaNiaDictionary(Of String, Field), ByVal parentFieldName As String, ByVal formType As FormType, ByVal sourceParentField As SourceParentField, ByRef baseField As BaseFieldType?, ByRef builtInField As BuiltInField?) As Field
-            ' An empty or missing dictionary returns before any parsing, so neither baseField nor
-            ' builtInField is set, even for a built-in name.
-            If customFields Is Nothing OrElse customFields.Count = 0 Then
-                Return Nothing
-            End If
-
             'We look for a match in the custom fields (indexed by Label) using the textual value of the parent field name as is seen by end user 
             'Search for ex.: myboxlabel (Text Box)
             If String.IsNullOrEmpty(parentFieldName) Then
@@ -472,15 +466,14 @@ Namespace Model.Designer
             End If
 
             'Verify that parentFieldName has expected certeria, ex.: "myBoxName (Text Box)"
-            Dim firstParenthesisIndex As Integer = parentFieldName.IndexOf(" (")
+            Dim firstParenthesisIndex As Integer = parentFieldName.LastIndexOf(" (")
             If firstParenthesisIndex = -1 Then
                 Return Nothing
             End If
 
-            ' Parsing splits at the first " (" and the first ")" after it. Example: for "myBox
+            ' Parsing splits at the last " (" and the first ")" after it. Example: for "myBox
             ' (Text Box)" the indexes are 5 and 15, so labelPart is "myBox" and fieldTypeString is
-            ' Substring(7, 8) = "Text Box". A label that itself contains " (" is cut at that
-            ' point.
+            ' Substring(7, 8) = "Text Box". A label that itself contains " (" stays whole.
             Dim endingParenthesisIndex As Integer = parentFieldName.IndexOf(")", firstParenthesisIndex)
             If endingParenthesisIndex = -1 Or endingParenthesisIndex <= firstParenthesisIndex Then
                 Return Nothing
@@ -516,6 +509,10 @@ Namespace Model.Designer
                     ' sourceParentField.
                     builtInField = Field.StringToBaseFieldType(provider, labelPart, sourceParentField)
                 Case Else
+                    ' An empty or missing dictionary cannot hold a custom field.
+                    If customFields Is Nothing OrElse customFields.Count = 0 Then
+                        Return Nothing
+                    End If
                     If customFields.ContainsKey(labelPart) Then
                         Return customFields(labelPart)
                     Else
