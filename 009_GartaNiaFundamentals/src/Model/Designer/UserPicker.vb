@@ -69,6 +69,7 @@ Namespace Model.Designer
 					ElseIf newObject.MembersOfUserGroupList.Count = 1 Then
 						newObject.MembersOfUserGroupList(0) = New MembersOfUserGroupListValue(selectedGroup.GroupId, selectedGroup.Name)
 					End If
+					newObject.MembersOfUserGroupListString = MembersOfUserGroupListValue.ToMembersOfUserGroupValueString(newObject.MembersOfUserGroupList)
 				End If
 			End If
 
@@ -386,8 +387,7 @@ Namespace Model.Designer
 				Return result
 			End Function
 			''' <summary>
-			''' TrimEnd takes a set of characters, so any trailing "~" of the last name is removed
-			''' along with the delimiter.
+			''' Only the final delimiter is removed, so a trailing "~" of the last name is kept.
 			''' </summary>
 			Public Shared Function ConvertMembersOfUserGroupListValueListToString(value As GartaNiaObjectList(Of MembersOfUserGroupListValue)) As String
 				Dim result As String = String.Empty
@@ -395,7 +395,7 @@ Namespace Model.Designer
 					result = result & groupListValue.ToString() & ListDelimiter
 				Next
 				'Remove last delimiter
-				result = result.TrimEnd((ListDelimiter.ToCharArray()))
+				If result.EndsWith(ListDelimiter) Then result = result.Substring(0, result.Length - ListDelimiter.Length)
 
 				Return result
 			End Function
