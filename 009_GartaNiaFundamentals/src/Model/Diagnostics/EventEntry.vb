@@ -177,6 +177,7 @@ Public Class EventEntry
 
         parentElement.AppendChild(element)
 
+        Return element
     End Function
 
     ''' <summary>
