@@ -89,6 +89,7 @@ Public Class ServiceStatus
 
         parentElement.AppendChild(element)
 
+        Return element
     End Function
 
     ''' <summary>
