@@ -128,6 +128,8 @@ Public Class SearchQuery
 				Return True
 			ElseIf ShipmentStatusId > -2 Then
 				Return True
+			ElseIf AdditionalShipmentId <> 0 Then
+				Return True
 			Else
 				Return False
 			End If
