@@ -499,7 +499,7 @@ Namespace Model.DigitalPost
                 extension = "." & extension
             End If
 
-            If Shipment.SupportedAttachmentExtensionsWithConversion.IndexOf(extension, StringComparison.OrdinalIgnoreCase) = -1 Then result = True
+            If Shipment.SupportedAttachmentExtensionsWithConversion.IndexOf(extension & ";", StringComparison.OrdinalIgnoreCase) = -1 Then result = True
 
             Return result
         End Function
