@@ -202,7 +202,7 @@ Namespace Model
         Private ReadOnly Property ScriptBlockRegEx As Regex
             Get
                 If _ScriptBlockRegEx Is Nothing Then
-                    _ScriptBlockRegEx = New Regex("(<script(.*)</script>)|(<style(.*)</style>)|(<!--(.*)-->)", RegexOptions.Compiled Or RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+                    _ScriptBlockRegEx = New Regex("(<script(.*?)</script>)|(<style(.*?)</style>)|(<!--(.*?)-->)", RegexOptions.Compiled Or RegexOptions.IgnoreCase Or RegexOptions.Singleline)
                 End If
                 Return _ScriptBlockRegEx
             End Get
@@ -265,9 +265,10 @@ Namespace Model
                 Else
                     plainText = HtmlTagRegEx.Replace(If(charsCountToGet = 0, plainText, plainText.Substring(0, If(plainText.Length > charsCountToGet * lengthMultiplier, charsCountToGet * lengthMultiplier, plainText.Length))), New MatchEvaluator(AddressOf EvaluateHtmlTagMatch))
                 End If
-                ' Runs of two or more whitespace characters become a single space. These runs
+                ' Runs of two or more whitespace characters become a single space, or a single
+                ' line break when line breaks are requested and the run holds one. These runs
                 ' include those produced by the tag replacements.
-                plainText = MultiplySpaceRegEx.Replace(plainText, " ")
+                plainText = MultiplySpaceRegEx.Replace(plainText, Function(m As Match) If(withNewLines AndAlso m.Value.Contains(vbLf), vbCrLf, " "))
                 plainText = StartEndSpaceRegEx.Replace(plainText, "")
                 ' Entities are decoded only after tag stripping, so a decoded "&lt;" can never be
                 ' taken for a tag. "&nbsp;" was already replaced by a space.
