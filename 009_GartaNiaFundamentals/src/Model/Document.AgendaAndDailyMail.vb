@@ -257,6 +257,7 @@ Namespace Model
                     document.Save(True, True, True, False, False, False,
                                   True, True, False, False, Part.Part.CopyPartsFromDocumentToParentFile.NoCopy, False, Int32.MinValue, Enums.CallerSource.General)
                 Catch ex As Exception
+                    Throw
                 End Try
 
             End If
