@@ -106,13 +106,14 @@ Namespace Model
         <Obsolete("This method is obsolete. In case in future it will need, please fix SP Document_IsUsedInActiveEnvelope", False)>
         Public Shared Function IsUsedInActiveEnvelope(provider As Provider, documentId As Integer) As Boolean
             If provider Is Nothing Then Throw New ArgumentNullException(NameOf(provider))
-            ' Provider errors are logged, not rethrown. The function then reaches its end without
-            ' a Return and yields False.
+            ' Provider errors are logged, not rethrown. The function then treats the document as
+            ' used and yields True.
             Try
                 Return provider.Document.IsUsedInActiveEnvelope(documentId)
             Catch ex As Exception
                 LogException.LogFromClient(provider, ex.ToString, True)
             End Try
+            Return True
         End Function
 
         Public Shared Function AreUsedInActiveEnvelope(provider As Provider, documentIds As String) As Boolean
@@ -130,8 +131,8 @@ Namespace Model
                 LogException.LogFromClient(provider, ex.ToString, True)
             End Try
 
-            ' Reached only after a logged exception. Nothing here is False.
-            Return Nothing
+            ' Reached only after a logged exception. The documents are treated as used.
+            Return True
         End Function
 
 #End Region
