@@ -425,12 +425,13 @@ Partial Public Class Document
                         End If
                     End If
                 ElseIf suppressExceptions = False Then
+                    If clientSideProvider IsNot Provider Then clientSideProvider.Dispose()
                     Throw ex
                 End If
             End Try
         End If
 
-        If clientSideProvider IsNot Nothing Then
+        If clientSideProvider IsNot Nothing AndAlso clientSideProvider IsNot Provider Then
             clientSideProvider.Dispose()
         End If
         clientSideProvider = Nothing
@@ -469,7 +470,12 @@ Partial Public Class Document
                     Dim clientSideProvider As Providers.WebService.Provider = DirectCast(Provider, Providers.WebService.Provider).Clone
                     If isPreviewTrackEnabled Then General.PreviewTrack("  ShowPdfPreview: cloning the provider (new web service session) took " & sw.ElapsedMilliseconds.ToString() & "ms")
                     If isPreviewTrackEnabled Then sw.Restart()
-                    pdfPreviewDocument = clientSideProvider.Document.ShowPdfPreview(Id, updateRecentlyUsed, showPublishVersion)
+                    Try
+                        pdfPreviewDocument = clientSideProvider.Document.ShowPdfPreview(Id, updateRecentlyUsed, showPublishVersion)
+                    Catch
+                        clientSideProvider.Dispose()
+                        Throw
+                    End Try
                     If isPreviewTrackEnabled Then General.PreviewTrack("  ShowPdfPreview: checking the document out on the server took " & sw.ElapsedMilliseconds.ToString() & "ms")
                     If isPreviewTrackEnabled Then sw.Restart()
                     If clientSideProvider IsNot Nothing Then
@@ -495,11 +501,18 @@ Partial Public Class Document
                 End If
             Catch ex As Exception
                 If isPreviewTrackEnabled Then General.PreviewTrack("  ShowPdfPreview FAILED: " & ex.Message)
-                ' On the KeyNotFoundException message the preview is requested once more through
-                ' the three-argument call. Other exceptions are only logged, server-side for a web
-                ' service provider and client-side otherwise, and are not rethrown.
+                ' On the KeyNotFoundException message the preview is requested once more with the
+                ' same arguments and the content is downloaded again. Other exceptions are only
+                ' logged, server-side for a web service provider and client-side otherwise, and are
+                ' not rethrown.
                 If ex.ToString.Contains("The given key was not present in the dictionary") Then
-                    pdfPreviewDocument = Provider.Document.ShowPdfPreview(Id, updateRecentlyUsed)
+                    pdfPreviewDocument = Provider.Document.ShowPdfPreview(Id, updateRecentlyUsed, showPublishVersion)
+                    If Provider.LoggedUserUsed AndAlso pdfPreviewDocument IsNot Nothing Then
+                        pdfPreviewDocument.CloneProvider()
+                        If GetContent(Provider, Id, LatestVersion.Id, destinationContentPath) Then
+                            pdfPreviewDocument.CheckOutPath = destinationContentPath
+                        End If
+                    End If
                 Else
                     If TypeOf Provider Is Providers.WebService.Provider Then
                         Log.LogException.LogFromServer(Provider, ex.ToString())
