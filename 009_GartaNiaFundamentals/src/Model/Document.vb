@@ -94,14 +94,17 @@ Namespace Model
             End If
             ' The provider is known to be non-null here, so this is Nothing only when Clone
             ' returned Nothing. In that case the load falls back to the caller's provider.
-            If storeSpecificProvider IsNot Nothing Then
-                document = storeSpecificProvider.Document.LoadById(id, isLoadParts, logViewProperties, logViewContent, loadAllProperties, loadMailList, loadKeyWords, loadConversations)
-            Else
-                document = provider.Document.LoadById(id, isLoadParts, logViewProperties, logViewContent, loadAllProperties, loadMailList, loadKeyWords, loadConversations)
-            End If
-            If storeSpecificProvider IsNot Nothing Then
-                storeSpecificProvider.Dispose()
-            End If
+            Try
+                If storeSpecificProvider IsNot Nothing Then
+                    document = storeSpecificProvider.Document.LoadById(id, isLoadParts, logViewProperties, logViewContent, loadAllProperties, loadMailList, loadKeyWords, loadConversations)
+                Else
+                    document = provider.Document.LoadById(id, isLoadParts, logViewProperties, logViewContent, loadAllProperties, loadMailList, loadKeyWords, loadConversations)
+                End If
+            Finally
+                If storeSpecificProvider IsNot Nothing AndAlso storeSpecificProvider IsNot provider Then
+                    storeSpecificProvider.Dispose()
+                End If
+            End Try
             storeSpecificProvider = Nothing
 
 
@@ -350,7 +353,7 @@ Namespace Model
                 Else
                     list = provider.Document.LoadByOneDriveIds(oneDriveIds)
                 End If
-                If storeSpecificProvider IsNot Nothing Then
+                If storeSpecificProvider IsNot Nothing AndAlso storeSpecificProvider IsNot provider Then
                     storeSpecificProvider.Dispose()
                 End If
                 storeSpecificProvider = Nothing
