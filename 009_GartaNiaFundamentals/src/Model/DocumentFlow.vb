@@ -105,10 +105,13 @@ Public Class DocumentFlow
                     If TypeOf Provider Is GartaNia.Fundamentals.Model.Providers.WebService.Provider Then
                         'In many threads
                         Dim newProvider As GartaNia.Fundamentals.Model.Providers.WebService.Provider = DirectCast(Provider, GartaNia.Fundamentals.Model.Providers.WebService.Provider).Clone()
-                        _ReferenceDocument = Model.Document.LoadById(newProvider, DocumentId, False, False, False, False, False, False, False)
-                        If newProvider IsNot Nothing Then
-                            newProvider.Dispose()
-                        End If
+                        Try
+                            _ReferenceDocument = Model.Document.LoadById(newProvider, DocumentId, False, False, False, False, False, False, False)
+                        Finally
+                            If newProvider IsNot Nothing Then
+                                newProvider.Dispose()
+                            End If
+                        End Try
                         newProvider = Nothing
                     Else
                         _ReferenceDocument = Model.Document.LoadById(Provider, DocumentId, False, False, False, False, False, False, False)
@@ -138,6 +141,7 @@ Public Class DocumentFlow
             ' and the next read rebuilds them.
             _DisplayStatus = Nothing
             _DisplayStatusForEmail = Nothing
+            _DisplayStatusCountList = Nothing
         End Set
     End Property
 
@@ -281,7 +285,7 @@ Public Class DocumentFlow
         image = Nothing
         text = ""
 
-        If DocumentFlowType.DocumentFlowResponseList Is Nothing Then Return False 'For DocumentFlows stored before
+        If DocumentFlowType Is Nothing OrElse DocumentFlowType.DocumentFlowResponseList Is Nothing Then Return False 'For DocumentFlows stored before
 
         Dim responseType2 As Enums.DocumentFlowResponseType = responseType
         If countStopResponse = True Then
