@@ -753,12 +753,15 @@ Public Class DocumentVersion
       End If
 
       Dim loadedVersion As DocumentVersion = Nothing
-      If (internalProvider IsNot Nothing) Then
-         loadedVersion = internalProvider.DocumentVersion.LoadActive(id)
-      End If
-      If (internalProvider IsNot Nothing) Then
-         internalProvider.Dispose()
-      End If
+      Try
+         If (internalProvider IsNot Nothing) Then
+            loadedVersion = internalProvider.DocumentVersion.LoadActive(id)
+         End If
+      Finally
+         If (internalProvider IsNot Nothing) AndAlso internalProvider IsNot provider Then
+            internalProvider.Dispose()
+         End If
+      End Try
       internalProvider = Nothing
       Return loadedVersion
 
@@ -872,7 +875,7 @@ Public Class DocumentVersion
                     System.IO.File.WriteAllText(tempFileName, dataString)
 
                     Dim fs As New System.IO.FileStream(tempFileName, System.IO.FileMode.Open)
-                    Dim uncompressedBytes(CInt(fs.Length)) As Byte
+                    Dim uncompressedBytes(CInt(fs.Length) - 1) As Byte
                     fs.Read(uncompressedBytes, 0, CInt(fs.Length))
                     fs.Close()
                     ' A failure to delete the temporary file is ignored, and the compressed file
@@ -1394,7 +1397,7 @@ Public Class DocumentVersion
    ''' </summary>
    Public Shared Function TryParseToShowDocumentTypeVersion(ByRef showDocumentTypeVersion As DocumentVersion.ShowDocumentTypeVersion, ByVal str As String) As Boolean
 
-      If String.IsNullOrEmpty(str.Trim()) Then Return False
+      If str Is Nothing OrElse String.IsNullOrEmpty(str.Trim()) Then Return False
 
       If str <> str.Trim() Then str = str.Trim()
       Dim newInt As Integer = -1
