@@ -149,6 +149,7 @@ Public Class FileReportObject
         Dim obj As New FileReportObject(provider)
         With obj
             .ObjectName = GetString(currentElement, "objectName")
+            If Not String.IsNullOrEmpty(GetString(currentElement, "fileType")) Then .FileTypes = New List(Of String)(GetString(currentElement, "fileType").Split(","c))
             .ObjectType = GetString(currentElement, "objectType")
             .Path = GetString(currentElement, "path")
             .ObjectLastEdited = GetDate(currentElement, "objectLastEdited")
@@ -176,6 +177,7 @@ Public Class FileReportObject
                         Dim obj As New FileReportObject(provider)
                         With obj
                             .ObjectName = GetString(childElement, "objectName")
+                            If Not String.IsNullOrEmpty(GetString(childElement, "fileType")) Then .FileTypes = New List(Of String)(GetString(childElement, "fileType").Split(","c))
                             .ObjectType = GetString(childElement, "objectType")
                             .Path = GetString(childElement, "path")
                             .ObjectLastEdited = GetDate(childElement, "objectLastEdited")
@@ -354,7 +356,6 @@ Public Class FileReportObject
                 strBuilder.Append(Label.GetLabel("@General_LastEditedSpecified", CStr(GartaNiaDate.AddLocalOffsetHours(note.Edited, localOffsetHoursSummer, localOffsetHoursWinter).ToString)))
                 strBuilder.Append(" ")
                 strBuilder.Append(Label.GetLabel("@General_By", CStr(note.EditedByLoginName)))
-                strBuilder.Append(")")
                 If Not String.IsNullOrEmpty(note.Body) Then
                     strBuilder.Append(vbCrLf)
                     strBuilder.Append(note.Body)
