@@ -320,7 +320,7 @@ Namespace Model.Email
         ''' </summary>
         Public Sub Save()
 
-            EmailAddress = EmailAddress.ToLower()
+            EmailAddress = EmailAddress.ToLowerInvariant()
             Provider.DestinationLog.Save(Me)
 
         End Sub
