@@ -290,6 +290,7 @@ Namespace Model.Explorers
                                                       ByVal objectCustomFieldsDictionary As Dictionary(Of String, String))
             Me.DocumentId = document.Id
             Me._Document = document
+            Me._File = Nothing
             Me.FileId = 0
             Me.LocalOffsetHoursSummer = localOffsetHoursSummer
             Me.LocalOffsetHoursWinter = localOffsetHoursWinter
@@ -334,6 +335,7 @@ Namespace Model.Explorers
                                                       ByVal localOffsetHoursWinter As Integer, ByVal fieldExtractor As FieldExtractor,
                                                       ByVal objectCustomFieldsDictionary As Dictionary(Of String, String))
             Me.DocumentId = 0
+            Me._Document = Nothing
             Me.FileId = file.Id
             Me._File = file
             Me.LocalOffsetHoursSummer = localOffsetHoursSummer
@@ -1412,7 +1414,7 @@ Namespace Model.Explorers
                 Case Enums.PredeterminedDate.LastYear
                     result = (New Date(dateTimeNow.Year, 12, 31)).Date
                 Case Enums.PredeterminedDate.LastQuarter
-                    result = (New Date(dateTimeNow.Year, CInt(3 * (dateTimeNow.Month - 1) / 3 + 5), 1)).AddDays(-1).Date
+                    result = (New Date(dateTimeNow.Year, 3 * ((dateTimeNow.Month - 1) \ 3) + 1, 1)).AddMonths(3).AddDays(-1).Date
                 Case Enums.PredeterminedDate.ThisMonth
                     result = dateTimeNow.AddDays(6 + System.Threading.Thread.CurrentThread.CurrentCulture.DateTimeFormat.FirstDayOfWeek - dateTimeNow.DayOfWeek).Date
                 Case Enums.PredeterminedDate.NextMonth
