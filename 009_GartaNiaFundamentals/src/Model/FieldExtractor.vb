@@ -269,17 +269,18 @@ Namespace Model
             If resetFields Then
                 _Fields = Nothing
             End If
-            ' This replaces the shared list even when fields is Nothing. In that case the next
-            ' read of Fields loads every field from the provider.
-            _Fields = fields
+            ' A fields list that is given replaces the shared list.
+            If fields IsNot Nothing Then
+                _Fields = fields
+            End If
 
             ' An unknown culture name makes the CultureInfo constructor throw, so none of the code
             ' below runs.
             Cultrure = New Globalization.CultureInfo(cultureName)
             ' This changes the culture of the calling thread, and the change remains after the
             ' constructor returns. Later calls on that thread that use no explicit culture follow
-            ' it, such as the Double.Parse in GetNumericValueAsString, ToShortTimeString,
-            ' ToShortDateString and the raw built-in dates.
+            ' it, such as the Double.Parse in GetNumericValueAsString, ToShortTimeString and
+            ' ToShortDateString.
             System.Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo(cultureName)
             ' The loaded object must match the table, because each CType below throws
             ' InvalidCastException otherwise.
@@ -908,7 +909,7 @@ Namespace Model
         ''' <summary>
         ''' Only the first space-separated token is used as the id, so a picker holding "12 34"
         ''' gives an extractor for record 12 only. Empty or non-numeric values, and ids that load
-        ''' nothing, return Nothing. Cultrure must be set because its Name is passed on. The nested
+        ''' nothing, return Nothing. The Name of Cultrure is passed on, or an empty name when it is not set. The nested
         ''' extractor keeps the shared field list (resetFields False) and copies ShowDisplayValue.
         ''' </summary>
         Private Function GetFieldExtractorForPicker(fieldType As BaseFieldType, fieldValue As String) As FieldExtractor
@@ -922,14 +923,14 @@ Namespace Model
 
                         contact = Contact.LoadById(Provider, pickerCustomerId, False, False)
                         If Not contact Is Nothing Then
-                            pickerExtractor = New FieldExtractor(Provider, contact, Cultrure.Name, ShowDisplayValue, False)
+                            pickerExtractor = New FieldExtractor(Provider, contact, If(Cultrure IsNot Nothing, Cultrure.Name, String.Empty), ShowDisplayValue, False)
                         End If
                     ElseIf fieldType = BaseFieldType.User Then
                         Dim user As User = Nothing
 
                         user = User.LoadById(Provider, pickerCustomerId, False, False)
                         If Not user Is Nothing Then
-                            pickerExtractor = New FieldExtractor(Provider, user, Cultrure.Name, ShowDisplayValue, False)
+                            pickerExtractor = New FieldExtractor(Provider, user, If(Cultrure IsNot Nothing, Cultrure.Name, String.Empty), ShowDisplayValue, False)
                         End If
                     End If
 
@@ -1061,12 +1062,13 @@ Namespace Model
                                 .RecordId = Me.RecordId
                                 .TableId = valueTableId
                                 .FieldName = field.Name.ToLower
-                                ' This turns display mode off for the whole instance, and it stays
-                                ' off after the method returns.
+                                ' Display mode is turned off for this read and then restored.
+                                Dim previousShowDisplayValue As Boolean = ShowDisplayValue
                                 ShowDisplayValue = False
                                 ' If ObjectCustomFields already holds this field, that stored
                                 ' value is returned instead of a new evaluation.
                                 .RawValue = GetCustomFieldValue(xmlDocument.DocumentElement, field)
+                                ShowDisplayValue = previousShowDisplayValue
                                 ' A missing value is stored as an empty string, so RawValue and
                                 ' Value are never Nothing.
                                 If String.IsNullOrEmpty(.RawValue) Then
@@ -1513,11 +1515,11 @@ exit_point:
 
                 Else
                     If DatePartOnly Then
-                        ' Unlike GetCustomDate, these ToString calls use the thread culture, so
-                        ' under a comma culture the raw value is written as "45296,5".
-                        returnValue = objectDate.Date.ToOADate.ToString
+                        ' As in GetCustomDate, the raw value uses '.' as the decimal separator,
+                        ' for example "45296.5".
+                        returnValue = objectDate.Date.ToOADate.ToString(System.Globalization.CultureInfo.InvariantCulture)
                     Else
-                        returnValue = objectDate.ToOADate.ToString
+                        returnValue = objectDate.ToOADate.ToString(System.Globalization.CultureInfo.InvariantCulture)
                     End If
                 End If
             End If
@@ -2561,9 +2563,9 @@ exit_point:
                         returnValue = Task.TaskTypeId
                     End If
                 Case GartaniaBuiltInField.TaskStartingDate
-                    returnValue = GetBuiltInDate(Task.DueDate, BuiltInField.TaskStartingDate)
+                    returnValue = GetBuiltInDate(Task.StartDate, BuiltInField.TaskStartingDate)
                 Case GartaniaBuiltInField.TaskDueDate
-                    returnValue = GetBuiltInDate(Task.StartDate, BuiltInField.TaskDueDate)
+                    returnValue = GetBuiltInDate(Task.DueDate, BuiltInField.TaskDueDate)
                 Case GartaniaBuiltInField.TaskPriority
                     If ShowDisplayValue Then
                         returnValue = Label.GetLabel(Task.PriorityToString, Provider)
