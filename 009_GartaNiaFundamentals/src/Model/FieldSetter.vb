@@ -202,14 +202,14 @@ Namespace Model
             GartaNiaObject.MergeCustomData(newObject, currentObject, True, Nothing, False)
         End Sub
         ''' <summary>
-        ''' These three flags are Shared, so every FieldSetter instance on every thread reads and
-        ''' writes the same values. SetField resets them only when it loads the record itself. Save
+        ''' These three flags belong to each FieldSetter instance, so instances do not share their
+        ''' values. SetField resets them only when it loads the record itself. Save
         ''' recomputes the custom-data and part flags from the snapshots, so only _ObjectChanged
         ''' keeps what the system-field setters wrote until Save reads it.
         ''' </summary>
-        Private Shared _CustomDataChanged As Boolean = False
-        Private Shared _PartsChanged As Boolean = False
-        Private Shared _ObjectChanged As Boolean = False
+        Private _CustomDataChanged As Boolean = False
+        Private _PartsChanged As Boolean = False
+        Private _ObjectChanged As Boolean = False
         ''' <summary>
         ''' Replaces all parts tied to this field with one part per picker entry.
         ''' </summary>
@@ -1099,11 +1099,13 @@ Namespace Model
                         Case Enums.TableId.Notification
 
                             If CBool(builtfield = MicrosoftOfficeProperty.GartaniaBuiltInField.TaskAssignedTo) Then
-                                Dim tNotif As Notification.TaskNotification = Notification.Notification.LoadById(DatabaseProvider, RecordId, False, False, False)
+                                Dim tNotif As Notification.TaskNotification = DirectCast(CurrentObject, Notification.TaskNotification)
                                 If CBool(fieldValues.IsValueSet AndAlso fieldValues.PickerDataList.Count > 0) Then
                                     tNotif.AssignedToId = fieldValues.PickerDataList(fieldValues.PickerDataList.Count - 1).RecordId
+                                    _ObjectChanged = True
                                 ElseIf CBool(fieldValues.IsSetToClear) Then
                                     tNotif.AssignedToId = 0
+                                    _ObjectChanged = True
                                 End If
                             Else
                                 Throw New NotImplementedException(String.Format("SetSystemFieldValue method does not support {0} system field under {1} type", TableId.ToString, TableId.ToString))
@@ -1189,7 +1191,7 @@ Namespace Model
         End Function
 
         ''' <summary>
-        ''' Parts are matched on FormFieldId, RecordId and PartTableId only. A different count is
+        ''' Parts are matched on FormFieldId, RecordId, PartTableId and PartRecordId only. A different count is
         ''' reported as a change.
         ''' </summary>
         Private Function PartDataChanged(ByVal first As GartaNiaObjectList(Of Part.Part), ByVal second As GartaNiaObjectList(Of Part.Part)) As Boolean
@@ -1199,7 +1201,7 @@ Namespace Model
             For Each p1 In first
                 p1Found = False
                 For Each p2 In second
-                    If CBool(p1.FormFieldId = p2.FormFieldId AndAlso p1.RecordId = p2.RecordId AndAlso p1.PartTableId = p2.PartTableId) Then
+                    If CBool(p1.FormFieldId = p2.FormFieldId AndAlso p1.RecordId = p2.RecordId AndAlso p1.PartTableId = p2.PartTableId AndAlso p1.PartRecordId = p2.PartRecordId) Then
                         p1Found = True
                     End If
                 Next
