@@ -1139,7 +1139,7 @@ Namespace Model
                             newFileObject.ParentFileId = SerializableObject.GetInteger(childElement, "fileId")
                             newFileObject.Title = SerializableObject.GetString(childElement, "title")
                             newFileObject.TypeId = SerializableObject.GetInteger(childElement, "typeId")
-                            newFileObject.Sort = SerializableObject.GetInteger(childElement, "sort")
+                            newFileObject.Sort = SerializableObject.GetDouble(childElement, "sort")
                             newFileObject.Guid = SerializableObject.GetString(childElement, "guid")
                             newFileObject.NodeType = CType(SerializableObject.GetInteger(childElement, "NodeType"), Enums.NodeType)
                             newFileObject.Created = SerializableObject.GetDate(childElement, "created")
@@ -1545,7 +1545,7 @@ Namespace Model
                 newFileObject.ParentFileId = SerializableObject.GetInteger(currentElement, "fileId")
                 newFileObject.Title = SerializableObject.GetString(currentElement, "title")
                 newFileObject.TypeId = SerializableObject.GetInteger(currentElement, "typeId")
-                newFileObject.Sort = SerializableObject.GetInteger(currentElement, "sort")
+                newFileObject.Sort = SerializableObject.GetDouble(currentElement, "sort")
                 newFileObject.Guid = SerializableObject.GetString(currentElement, "guid")
                 newFileObject.NodeType = CType(SerializableObject.GetInteger(currentElement, "NodeType"), Enums.NodeType)
                 newFileObject.Created = SerializableObject.GetDate(currentElement, "created")
@@ -2161,15 +2161,18 @@ Namespace Model
             End If
 
             Dim isInUse As Boolean = False
-            If Not sideProvider Is Nothing Then
-                isInUse = sideProvider.File.InUse(fileId)
-            Else
-                isInUse = provider.File.InUse(fileId)
-            End If
-            If Not sideProvider Is Nothing Then
-                sideProvider.Dispose()
-            End If
-            sideProvider = Nothing
+            Try
+                If Not sideProvider Is Nothing Then
+                    isInUse = sideProvider.File.InUse(fileId)
+                Else
+                    isInUse = provider.File.InUse(fileId)
+                End If
+            Finally
+                If Not sideProvider Is Nothing Then
+                    sideProvider.Dispose()
+                End If
+                sideProvider = Nothing
+            End Try
             Return isInUse
         End Function
 
