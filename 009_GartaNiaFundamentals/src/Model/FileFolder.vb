@@ -475,9 +475,8 @@ Namespace Model
                 If folder.Type <> fileFolderType Then
                     folder.Name = GetFileFolderName(provider, parentFolderId, parentFolderType, fileFolderName, suffixNumber)
                     folder.Save()
-                    ' The folder kind is passed as Regular here, not the caller's isImageFolder
-                    ' value.
-                    Return GetByParentAndPath(provider, parentFolderId, parentFolderType, fileFolderName, FolderTypes.Regular, fileFolderType, False)
+                    ' The caller's isImageFolder value is passed on as the folder kind.
+                    Return GetByParentAndPath(provider, parentFolderId, parentFolderType, fileFolderName, isImageFolder, fileFolderType, False)
                 Else
                     Return folder
                 End If
