@@ -176,7 +176,7 @@ Public Class FormulaField
     ''' <param name="item2">Criteria 2.</param>
     ''' <returns>Flag to indicate whether or not the criteria are equal.</returns>
     Public Overloads Shared Operator =(item1 As FormulaField, item2 As FormulaField) As Boolean
-        Return item1.Equals(item2)
+        Return If(item1 Is Nothing, item2 Is Nothing, item1.Equals(item2))
     End Operator
 
     ''' <summary>
@@ -186,7 +186,7 @@ Public Class FormulaField
     ''' <param name="item2">Criteria 2.</param>
     ''' <returns>Flag to indicate whether or the criteria are not equal.</returns>
     Public Overloads Shared Operator <>(item1 As FormulaField, item2 As FormulaField) As Boolean
-        Return Not item1.Equals(item2)
+        Return Not If(item1 Is Nothing, item2 Is Nothing, item1.Equals(item2))
     End Operator
 
 #End Region
