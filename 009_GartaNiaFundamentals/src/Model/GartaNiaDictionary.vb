@@ -459,7 +459,7 @@ Namespace Model
                         If key.HasAttribute("TKey") Then
                             ' Enum.Parse accepts both a member name and the numeric form written
                             ' by ToXmlNew.
-                            Dim TKeyObj As TKey = CType(System.Enum.Parse(GetType(TKey), key.Attributes("TKey").Value), TKey)
+                            Dim TKeyObj As TKey = If(GetType(TKey).IsEnum, CType(System.Enum.Parse(GetType(TKey), key.Attributes("TKey").Value), TKey), CType(CObj(key.Attributes("TKey").Value), TKey))
                             Dim TValueString As String = key.Attributes("TValue").Value
                             Dim TValueObj As GartaNiaObjectList(Of UserPreferences) = GartaNiaObjectList(Of UserPreferences).FromXmlString(CType(provider.UserPreferences, ProviderBase(Of UserPreferences)), TValueString)
                             collection.Add(TKeyObj, CType(CObj(TValueObj), TValue))
@@ -703,7 +703,7 @@ Namespace Model
                         ' is allowed.
                         Destination.Remove(keyPair.Key)
                         Destination.Add(keyPair.Key, keyPair.Value)
-                    Else
+                    ElseIf Not Destination.ContainsKey(keyPair.Key) Then
                         Destination.Add(keyPair.Key, keyPair.Value)
                     End If
                 Next
