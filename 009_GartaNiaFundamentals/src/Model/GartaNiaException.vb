@@ -51,11 +51,11 @@ Namespace Model
                     If childNode.Name = name Then
 
                         Dim currentElement As XmlElement = TryCast(childNode, XmlElement)
-                        If currentElement IsNot Nothing AndAlso currentElement.FirstChild IsNot Nothing Then
+                        If currentElement IsNot Nothing AndAlso currentElement.SelectSingleNode("*") IsNot Nothing Then
                             ' The element called name is only a wrapper, and the record is its
-                            ' first child. Only the first matching wrapper that has a child is
-                            ' read; later ones are ignored.
-                            Return FromXml(TryCast(currentElement.FirstChild, XmlElement))
+                            ' first child element. Only the first matching wrapper that has a child
+                            ' element is read; later ones are ignored.
+                            Return FromXml(TryCast(currentElement.SelectSingleNode("*"), XmlElement))
                         End If
 
                     End If
