@@ -200,6 +200,7 @@ Namespace Model
         ''' If true, we should write some extra debug info to this file!
         ''' </summary>
         Private Shared _Debug_CasheExistsDebugFiles As Dictionary(Of String, Boolean)
+        Private Shared ReadOnly Debug_CasheExistsDebugFilesLock As New Object()
         Private Shared ReadOnly Property Debug_CasheExistsDebugFiles As Dictionary(Of String, Boolean)
             Get
                 If _Debug_CasheExistsDebugFiles Is Nothing Then
@@ -211,14 +212,16 @@ Namespace Model
         Private Shared Sub Debug_CasheExistsDebugFilesAddValue(debugFileName As String, value As Boolean)
             If Not String.IsNullOrEmpty(debugFileName) Then
                 Try
-                    If Debug_CasheExistsDebugFiles IsNot Nothing Then
-                        ' The first value recorded for a name wins, and later values are ignored.
-                        ' Keys compare case-sensitively, so "debug_1.txt" and "DEBUG_1.txt" are
-                        ' cached separately.
-                        If Not Debug_CasheExistsDebugFiles.ContainsKey(debugFileName) Then
-                            Debug_CasheExistsDebugFiles.Add(debugFileName, value)
+                    SyncLock Debug_CasheExistsDebugFilesLock
+                        If Debug_CasheExistsDebugFiles IsNot Nothing Then
+                            ' The first value recorded for a name wins, and later values are ignored.
+                            ' Keys compare case-sensitively, so "debug_1.txt" and "DEBUG_1.txt" are
+                            ' cached separately.
+                            If Not Debug_CasheExistsDebugFiles.ContainsKey(debugFileName) Then
+                                Debug_CasheExistsDebugFiles.Add(debugFileName, value)
+                            End If
                         End If
-                    End If
+                    End SyncLock
                 Catch ex As Exception
                     'nothing
                 End Try
@@ -229,13 +232,15 @@ Namespace Model
             ' The suffix test is case-sensitive, so a name ending in ".TXT" is rejected.
             If Not debugFileName.EndsWith(".txt") Then Return False
             Try
-                If Debug_CasheExistsDebugFiles IsNot Nothing Then
-                    ' Existence is decided once per name per process. A cache hit never touches
-                    ' the disk, so a debug file added after the first check stays ignored.
-                    If Debug_CasheExistsDebugFiles.ContainsKey(debugFileName) Then
-                        Return Debug_CasheExistsDebugFiles.Item(debugFileName)
+                SyncLock Debug_CasheExistsDebugFilesLock
+                    If Debug_CasheExistsDebugFiles IsNot Nothing Then
+                        ' Existence is decided once per name per process. A cache hit never touches
+                        ' the disk, so a debug file added after the first check stays ignored.
+                        If Debug_CasheExistsDebugFiles.ContainsKey(debugFileName) Then
+                            Return Debug_CasheExistsDebugFiles.Item(debugFileName)
+                        End If
                     End If
-                End If
+                End SyncLock
 
                 Dim trackFilePath As String = Path.Combine(Path.GetDirectoryName([Assembly].GetExecutingAssembly().GetName().CodeBase.Replace("file:///", "").Replace("\", "/")), debugFileName)
                 If System.IO.File.Exists(trackFilePath) Then
