@@ -441,7 +441,7 @@ Namespace Model.HierachyItems
                     ' The file's RefNodeId and NodeType become its parent link in the hierarchy.
                     hierarchyFile.ParentId = .RefNodeId
                     hierarchyFile.ParentType = .NodeType
-                    hierarchyFile.Type = NodeType.Person
+                    hierarchyFile.Type = NodeType.File
                     hierarchyFile.TypeName = .FileType.Name
                     hierarchyFile.FileTypeId = .TypeId
                     hierarchyFile.DisplayName = .DisplayTitle
