@@ -318,8 +318,8 @@ Namespace Model.HierachyItems.Organization
             aFile.RefNodeId = Me.ParentId
             aFile.NodeType = Me.ParentType
             aFile.ParentFileId = Me.FileId
-            ' The record's Title is taken from DisplayName.
-            aFile.Title = Me.DisplayName
+            ' The record's Title is taken from Title, or from DisplayName when Title was not filled.
+            aFile.Title = If(String.IsNullOrEmpty(Me.Title), Me.DisplayName, Me.Title)
             aFile.Description = Me.Description
             aFile.TypeId = Me.FileTypeId
             aFile.Status = Me.StatusId
