@@ -187,7 +187,7 @@ Namespace Model.HierachyItems.Organization
                     _CharCount = parameters(2)
                 ElseIf _Name = "MID" Then
                     _Field = parameters(1)
-                    _StartPosition = parameters(2)
+                    _StartPosition = Math.Max(CInt(parameters(2)), 1)
                     ' Execute uses this as a character count, not a position.
                     _EndPosition = parameters(3)
                 Else
@@ -470,17 +470,17 @@ Namespace Model.HierachyItems.Organization
             Inherits GartaNiaObjectList(Of DateOperation)
 
             ''' <summary>
-            ''' Greedy within one line: the match runs from the first '(DATE,' to the last ')', so
-            ''' two date tokens on one line form a single match.
+            ''' Lazy: the match runs from '(DATE,' to the nearest ')', so two date tokens on one
+            ''' line form separate matches.
             ''' </summary>
-            Private Const DATE_PATTERN As String = "\(DATE,.*\)"
+            Private Const DATE_PATTERN As String = "\(DATE,.*?\)"
 
             Private _Format As String
             Private _ResultFormatString As String
 
             ''' <summary>
-            ''' Runs on text that already holds the field values, so a ')' inside a file name can
-            ''' extend the date match.
+            ''' Runs on text that already holds the field values; each date match ends at the
+            ''' first ')' after '(DATE,'.
             ''' </summary>
             Public Sub New(format As String)
                 Try
