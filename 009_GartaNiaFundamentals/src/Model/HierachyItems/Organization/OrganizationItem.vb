@@ -440,18 +440,20 @@ Namespace Model.HierachyItems.Organization
       End If
 
       Dim items As GartaNiaObjectList(Of HierarchyItem)
-      If pc IsNot Nothing Then
-        items = pc.OrganizationHierachy.LoadByParent(parent.ParentId, parent.ParentType, documentViewId, fileViewId, nextNodeId, nextNodeType, False, True, False, False, False, 0, 0, "", "", 0, 0, "", FolderTypes.Regular, EmailGroupType.Undefined, String.Empty, _
-               False, False, False, False, False, String.Empty, False, False, FavouritesListFilter.All, False, 0)
-      Else
-        items = provider.OrganizationHierachy.LoadByParent(parent.ParentId, parent.ParentType, documentViewId, fileViewId, nextNodeId, nextNodeType, False, True, False, False, False, 0, 0, "", "", 0, 0, "", FolderTypes.Regular, EmailGroupType.Undefined, String.Empty, _
-               False, False, False, False, False, String.Empty, False, False, FavouritesListFilter.All, False, 0)
-      End If
-
-      If pc IsNot Nothing Then
-        pc.Dispose()
-      End If
-      pc = Nothing
+      Try
+        If pc IsNot Nothing Then
+          items = pc.OrganizationHierachy.LoadByParent(parent.Id, parent.Type, documentViewId, fileViewId, nextNodeId, nextNodeType, False, True, False, False, False, 0, 0, "", "", 0, 0, "", FolderTypes.Regular, EmailGroupType.Undefined, String.Empty, _
+                 False, False, False, False, False, String.Empty, False, False, FavouritesListFilter.All, False, 0)
+        Else
+          items = provider.OrganizationHierachy.LoadByParent(parent.Id, parent.Type, documentViewId, fileViewId, nextNodeId, nextNodeType, False, True, False, False, False, 0, 0, "", "", 0, 0, "", FolderTypes.Regular, EmailGroupType.Undefined, String.Empty, _
+                 False, False, False, False, False, String.Empty, False, False, FavouritesListFilter.All, False, 0)
+        End If
+      Finally
+        If pc IsNot Nothing AndAlso pc IsNot provider Then
+          pc.Dispose()
+        End If
+        pc = Nothing
+      End Try
 
       Return items
     End Function
@@ -818,6 +820,10 @@ Namespace Model.HierachyItems.Organization
         End If
         If Me.HasNotes Then
           SetAttribute(newElement, "hasNotes", Me.HasNotes)
+        End If
+
+        If Me.HasShortcut Then
+          SetAttribute(newElement, "hasShortcut", Me.HasShortcut)
         End If
 
         If Me.IsInFavourites Then
