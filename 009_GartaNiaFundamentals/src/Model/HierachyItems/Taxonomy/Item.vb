@@ -153,7 +153,7 @@ Namespace Model.HierachyItems.Taxonomy
         End Function
 
         Public Shared Function LoadByAlias(ByVal provider As Provider, ByVal [alias] As String) As Item
-            If [alias].Length = 0 Then
+            If String.IsNullOrEmpty([alias]) Then
                 Return Nothing
             End If
 
@@ -474,7 +474,9 @@ Namespace Model.HierachyItems.Taxonomy
             ' Aliases must be unique across the whole tree, not just under one parent. The first
             ' occurrence is recorded, and each later one appends the alias, the name, a line break
             ' and ";" to errors. Three equal aliases therefore give two entries.
-            If (checkedCollection.Contains(sAlias)) Then
+            If sAlias Is Nothing Then
+                errors = errors & groupName & vbCrLf & ";"
+            ElseIf (checkedCollection.Contains(sAlias)) Then
                 errors = errors & sAlias & " " & groupName & vbCrLf & ";"
             Else
                 checkedCollection.Add(sAlias)
@@ -506,7 +508,8 @@ Namespace Model.HierachyItems.Taxonomy
             For Each nNode As XmlNode In parentNode.ChildNodes
                 Select Case nNode.Name()
                     Case "groupName"
-                        sAlias = nNode.Attributes.Item("id").Value
+                        Dim idAttribute As XmlAttribute = nNode.Attributes.Item("id")
+                        sAlias = If(idAttribute Is Nothing, Nothing, idAttribute.Value)
                         groupName = nNode.InnerText
                         flags = flags Or 1
                     Case "groupNote"
