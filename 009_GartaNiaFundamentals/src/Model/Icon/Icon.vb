@@ -419,7 +419,7 @@ Public Class Icon
     End Function
 
     Public Function InUse(iconId As Integer) As Boolean
-        Return Provider.Icon.InUse(Me.IconId)
+        Return Provider.Icon.InUse(iconId)
     End Function
 
     ''' <summary>
