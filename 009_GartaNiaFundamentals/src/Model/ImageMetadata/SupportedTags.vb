@@ -146,7 +146,7 @@ Namespace Model.ImageMetadata
             Me.Add(&HA20F, New ExifTag(ImageMetadataType.FocalPlaneYResolution, &HA20F _
                                            , "FocalPlaneYResolution", "FocalPlaneYResolution"))
             Me.Add(&HA215, New ExifTag(ImageMetadataType.ExposureIndex, &HA215 _
-                                           , "ExposureIndex", "xposureIndex"))
+                                           , "ExposureIndex", "ExposureIndex"))
             Me.Add(&HA404, New ExifTag(ImageMetadataType.DigitalZoomRatio, &HA404 _
                                            , "DigitalZoomRatio", "DigitalZoomRatio"))
             Me.Add(&HA407, New ExifTag(ImageMetadataType.GainControl, &HA407 _
