@@ -42,7 +42,8 @@ Public Class ImageTransformHistory
 
       ' A Tag of any other type counts as no history, and the destination's Tag is replaced.
       If sourceBitmap IsNot Nothing AndAlso sourceBitmap.Tag IsNot Nothing AndAlso TypeOf sourceBitmap.Tag Is ImageTransformHistory Then
-        imageTransformHistoryObject = TryCast(sourceBitmap.Tag, ImageTransformHistory)
+        imageTransformHistoryObject = New ImageTransformHistory
+        imageTransformHistoryObject.TransformActionList.AddRange(TryCast(sourceBitmap.Tag, ImageTransformHistory).TransformActionList)
       End If
 
       ' If there is no source or source history, the destination gets a new history holding only
@@ -51,8 +52,8 @@ Public Class ImageTransformHistory
 
       Dim transformAction = New TransformAction(actionType)
 
-      ' The source's history is reused by reference, so this action also shows up in the source's
-      ' history.
+      ' The source's history is copied into a new list, so this action does not show up in the
+      ' source's history.
       imageTransformHistoryObject.TransformActionList.Add(transformAction)
 
       destBitmap.Tag = imageTransformHistoryObject
