@@ -133,7 +133,7 @@ Namespace Model
 				g.DrawImage(image, New Rectangle(New Point(0, 0), size))
 			End Using
 
-			Dim TempBitmap As Bitmap = bm
+			Dim TempBitmap As Bitmap = TryCast(image, Bitmap)
 			Model.ImageTransformHistory.BitmapCopyTagAndAddNewAction(provider, TempBitmap, bm, Model.TransformAction.ActionType.ResizeImage)
 
 			Return bm
@@ -242,6 +242,7 @@ Namespace Model
 				If sourceBitmap Is Nothing Then Return sourceBitmap
 				If Not IsTableIdNeedCropToCircle(tableId) Then Return sourceBitmap
 				If Model.ImageTransformHistory.IsAlreadyCroppedToCircle(provider, sourceBitmap) Then Return sourceBitmap
+				Dim inputBitmap As System.Drawing.Bitmap = sourceBitmap
 
 				If sourceBitmap.Width <> sourceBitmap.Height Then
 					'The purpose of this function is to make the canvas size of the input file into a square.
@@ -274,15 +275,17 @@ Namespace Model
 						' TextureBrush anchors the source at the canvas origin, so the ellipse at
 						' offset 1 shows the source's own pixels unscaled. The circle is cut out
 						' of the picture, not a shrunken copy of it.
-						Dim tBrush As Brush = New TextureBrush(sourceBitmap)        'set the background image
-						myPath.AddEllipse(padding, padding, originalEllipseSize, originalEllipseSize)
-						g2.FillPath(tBrush, myPath)
+						Using tBrush As Brush = New TextureBrush(sourceBitmap)        'set the background image
+							myPath.AddEllipse(padding, padding, originalEllipseSize, originalEllipseSize)
+							g2.FillPath(tBrush, myPath)
+						End Using
 					End Using
 				End Using
 
 				' For non-square input, sourceBitmap here is the square copy, not the caller's
 				' bitmap.
 				ImageTransformHistory.BitmapCopyTagAndAddNewAction(provider, sourceBitmap, newBitmap, TransformAction.ActionType.ImageCropToCircleByAntiAlias)
+				If sourceBitmap IsNot inputBitmap Then sourceBitmap.Dispose()
 				Return newBitmap
 			Catch ex As Exception
 				Dim Function_name As String = "13500816"
