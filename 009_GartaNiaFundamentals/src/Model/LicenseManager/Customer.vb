@@ -171,9 +171,12 @@ Public Class Customer
         If provider Is Nothing Then Throw New ArgumentNullException("provider")
 
         Dim customerList = provider.Customer.LoadAll()
-        ' A Nothing result keeps the old cache. The list is stored here without sorting, and only
-        ' CustomersInCache sorts it by Name.
-        If customerList IsNot Nothing Then _CustomersInCache = customerList
+        ' A Nothing result keeps the old cache. The list is stored here and sorted by Name in
+        ' place, so the cache stays in Name order.
+        If customerList IsNot Nothing Then
+            _CustomersInCache = customerList
+            If customerList.Count > 0 Then customerList.Sort("Name", System.ComponentModel.ListSortDirection.Ascending)
+        End If
 
         Return customerList
 
