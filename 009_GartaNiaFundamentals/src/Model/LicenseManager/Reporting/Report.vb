@@ -350,7 +350,7 @@ Namespace Model.LicenseManager.Reporting
 				Dim versionNamesList As New List(Of Version)
 				For Each versionId As Integer In versionIdsCollection
 					Dim vers = Version.VersionInCacheByVersionId(Provider, versionId)
-					versionNamesList.Add(vers)
+					If vers IsNot Nothing Then versionNamesList.Add(vers)
 				Next
 				If versionNamesList IsNot Nothing AndAlso versionNamesList.Count > 0 Then
 					versionNamesList.Sort(AddressOf VersionComparer)
