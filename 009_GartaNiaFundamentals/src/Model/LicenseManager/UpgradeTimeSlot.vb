@@ -105,20 +105,22 @@ Namespace Model.LicenseManager
         ''' <summary>
         ''' Monday to Thursday the working window is 0900 to 1600, Friday 0900 to 1500. The result
         ''' is the larger overrun, before opening or after closing, not their sum. For example,
-        ''' Monday 0800 to 1000 gives Max(1000 - 1600, 900 - 800) = 100, which is 1.0 hour. Friday
-        ''' 1400 to 1630 gives 130, which is 1.5 hours.
+        ''' Monday 0800 to 1000 gives Max(600 - 960, 540 - 480) = 60 minutes, which is 1.0 hour.
+        ''' Friday 1400 to 1630 gives 90 minutes, which is 1.5 hours.
         ''' </summary>
         Public ReadOnly Property GetOutsideWorkingHours() As Double
             Get
                 Dim value As Double
+                Dim fromMinutes As Integer = UpgradeTimeFromHours * 60 + UpgradeTimeFromMinutes
+                Dim toMinutes As Integer = UpgradeTimeToHours * 60 + UpgradeTimeToMinutes
 
                 Select Case UpgradeDate.DayOfWeek
                     Case DayOfWeek.Monday, DayOfWeek.Tuesday, DayOfWeek.Wednesday, DayOfWeek.Thursday
-                        value = Math.Max(UpgradeTimeTo - 1600, 900 - UpgradeTimeFrom)
+                        value = Math.Max(toMinutes - 16 * 60, 9 * 60 - fromMinutes)
                     Case DayOfWeek.Friday
-                        value = Math.Max(UpgradeTimeTo - 1500, 900 - UpgradeTimeFrom)
+                        value = Math.Max(toMinutes - 15 * 60, 9 * 60 - fromMinutes)
                     Case Else
-                        value = UpgradeTimeToHours - UpgradeTimeFromHours + 1
+                        value = toMinutes - fromMinutes
                 End Select
 
                 ' A slot wholly inside working hours produces a negative overrun, which is clamped
@@ -126,8 +128,8 @@ Namespace Model.LicenseManager
                 value = Math.Max(value, 0.0)
 
                 If value > 0.0 Then
-                    ' Converts an HHMM difference to hours: 130 becomes 1 + 30 / 60 = 1.5.
-                    value = CLng(value) \ 100 + (value Mod 100) / 60.0
+                    ' Converts a difference in minutes to hours: 90 becomes 90 / 60 = 1.5.
+                    value = value / 60.0
                 End If
 
                 Return value
@@ -136,10 +138,10 @@ Namespace Model.LicenseManager
 
         Public ReadOnly Property TimeSlotDuration() As Double
             Get
-                ' Same HHMM-to-hours step: 1000 to 1230 gives 230, which is 2 + 30 / 60 = 2.5
+                ' Same minutes-to-hours step: 1000 to 1230 gives 150 minutes, which is 150 / 60 = 2.5
                 ' hours.
-                Dim value As Integer = UpgradeTimeTo - UpgradeTimeFrom
-                Return value \ 100L + (value Mod 100) / 60.0
+                Dim value As Integer = (UpgradeTimeToHours * 60 + UpgradeTimeToMinutes) - (UpgradeTimeFromHours * 60 + UpgradeTimeFromMinutes)
+                Return value / 60.0
             End Get
         End Property
 
