@@ -109,13 +109,15 @@ Namespace Model
       End If
 
       Dim result As LinkedPicture
-      If Not localProvider Is Nothing Then
-        result = localProvider.LinkedPicture.LoadThumbByRecordId(tableId, recordId)
-      Else
-        result = provider.LinkedPicture.LoadThumbByRecordId(tableId, recordId)
-      End If
-
-      If Not localProvider Is Nothing Then localProvider.Dispose()
+      Try
+        If Not localProvider Is Nothing Then
+          result = localProvider.LinkedPicture.LoadThumbByRecordId(tableId, recordId)
+        Else
+          result = provider.LinkedPicture.LoadThumbByRecordId(tableId, recordId)
+        End If
+      Finally
+        If Not localProvider Is Nothing AndAlso Not localProvider Is provider Then localProvider.Dispose()
+      End Try
       localProvider = Nothing
 
       Return result
@@ -142,7 +144,7 @@ Namespace Model
         result = provider.LinkedPicture.GetListOfUserIdWithLinkedPicture(mAXLastEdited)
       End If
 
-      If Not localProvider Is Nothing Then localProvider.Dispose()
+      If Not localProvider Is Nothing AndAlso Not localProvider Is provider Then localProvider.Dispose()
       localProvider = Nothing
 
       Return result
@@ -452,9 +454,13 @@ Namespace Model
       ' OriginalPicture must hold decodable image data; a Bitmap built from an empty or invalid
       ' stream throws.
       Dim stream = New MemoryStream(OriginalPicture)
-      Dim result = CropImage(New Bitmap(stream), ThumbArea)
-      result = Imaging.FitImage(result, ThumbSize, Imaging.ImageFitOptions.GrowAndShrink)
-      ThumbPicture = ImageToBytes(result)
+      Using original As New Bitmap(stream)
+        Dim cropped = CropImage(original, ThumbArea)
+        Dim result = Imaging.FitImage(cropped, ThumbSize, Imaging.ImageFitOptions.GrowAndShrink)
+        ThumbPicture = ImageToBytes(result)
+        If cropped IsNot result Then cropped.Dispose()
+        result.Dispose()
+      End Using
     End Sub
 
     Public Shared Function CropImage(ByVal image As Image, ByVal area As Rectangle) As Bitmap
