@@ -385,7 +385,7 @@ Public Class Label : Inherits GartaNiaObject : Implements ICloneable
         Set(value As String)
             ' Text made only of whitespace counts as empty and removes the item. A non-empty value
             ' is stored untrimmed, whereas CustomText stores the trimmed value.
-            If Not String.IsNullOrEmpty(value.Trim) Then
+            If Not String.IsNullOrEmpty(value) AndAlso Not String.IsNullOrEmpty(value.Trim) Then
                 Dim originalItem As LabelItem = OriginalLabels(LanguageFilter)
                 If originalItem Is Nothing Then
                     originalItem = OriginalLabelItem.Create(Provider, Me, LangageObject, value)
@@ -576,8 +576,8 @@ Public Class Label : Inherits GartaNiaObject : Implements ICloneable
     ''' <remarks>The search text is not trimmed, so white space can be used in the search and comparison</remarks>
     Public Shared Function SearchByLanguageShowAll(provider As Provider, searchText As String, searchEntireText As Boolean, language As Enums.Languages) As GartaNiaObjectList(Of Label)
         If provider Is Nothing Then Throw New ArgumentNullException("provider")
-        ' Nothing and "" throw here as well; only non-empty text reaches the provider.
-        If searchText Is Nothing OrElse searchText = String.Empty Then Throw New ArgumentOutOfRangeException("searchText", searchText, "The parameter not have a empty")
+        ' Only Nothing throws here; empty text reaches the provider so that all labels are shown.
+        If searchText Is Nothing Then Throw New ArgumentOutOfRangeException("searchText", searchText, "The parameter not have a empty")
 
         Return provider.Label.SearchByLanguageShowAll(searchText, searchEntireText, language)
 
@@ -744,12 +744,11 @@ Public Class Label : Inherits GartaNiaObject : Implements ICloneable
     ''' </remarks>
     Public Shared Sub Save(provider As Provider, label As Label, typeLabel As enTypeLabel)
         If provider Is Nothing Then Throw New ArgumentNullException("provider")
-        If label.CustomLabelsList IsNot Nothing AndAlso label.OriginalLabelsList IsNot Nothing AndAlso label.CustomLabelsList.Count > 0 AndAlso label.OriginalLabelsList.Count > 0 Then
+        If (label.CustomLabelsList IsNot Nothing AndAlso label.CustomLabelsList.Count > 0) OrElse (label.OriginalLabelsList IsNot Nothing AndAlso label.OriginalLabelsList.Count > 0) Then
             provider.Label.SaveAllLabel(label)
         Else
-            provider.Label.SaveByAlias(label.Alias, label.TypeLabel)
+            provider.Label.SaveByAlias(label.Alias, typeLabel)
         End If
-        provider.Label.SaveAllLabel(label)
     End Sub
 
     ''' <summary>
@@ -1054,13 +1053,12 @@ Public Class Label : Inherits GartaNiaObject : Implements ICloneable
         Catch ex As Exception
             Dim s As String = ex.ToString
             If Not String.IsNullOrEmpty(Me.Alias) Then s = String.Format("Exception for Alias: {0}", Me.Alias) & vbNewLine & s
-            s.ToString()
+            Return s
         End Try
 
 #End If
 
-        ' In release builds this is the only return. In debug builds it is reached only after an
-        ' exception was caught, so the caller gets an empty string.
+        ' In release builds this is the only return. In debug builds it is not reached.
         Return String.Empty
     End Function
 
