@@ -839,15 +839,17 @@ Namespace Model.Log
 
             Dim result As Integer = 0
 
-            If (prov IsNot Nothing) Then
-                result = prov.LogEntry.Save(Me)
-            End If
+            Try
+                If (prov IsNot Nothing) Then
+                    result = prov.LogEntry.Save(Me)
+                End If
+            Finally
+                If (prov IsNot Nothing) Then
+                    prov.Dispose()
+                End If
 
-            If (prov IsNot Nothing) Then
-                prov.Dispose()
-            End If
-
-            prov = Nothing
+                prov = Nothing
+            End Try
 
             ' Only -1 is taken as a failed save and leaves LogEntryId unchanged. Any other value
             ' is stored as the id, including 0 when there was no provider to save with.
