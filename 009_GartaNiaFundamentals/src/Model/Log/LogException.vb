@@ -326,6 +326,7 @@ Namespace Model.Log
 
 #Region "MultipleLog"
         Private Shared _PrefixExceptinDict As Dictionary(Of String, Date)
+        Private Shared ReadOnly _PrefixExceptionLock As New Object()
 
         Private Shared ReadOnly Property PrefixExceptionDict() As Dictionary(Of String, Date)
             Get
@@ -344,6 +345,7 @@ Namespace Model.Log
         ''' </summary>
         Private Shared Sub MultipleLogClearPrefixExceptionDictByOldRecords()
             Try
+                SyncLock _PrefixExceptionLock
                 If PrefixExceptionDict Is Nothing Then Return
 
                 Dim keyListForRemoving As List(Of String) = New List(Of String)
@@ -367,6 +369,7 @@ Namespace Model.Log
                         End If
                     Next
                 End If
+                End SyncLock
 
             Catch ex As Exception
             End Try
@@ -387,6 +390,7 @@ Namespace Model.Log
         ''' </summary>
         Private Shared Function MultipleLogCheckPrefixForAddLog(prefixException As String) As Boolean
             Try
+                SyncLock _PrefixExceptionLock
                 If PrefixExceptionDict Is Nothing Then Return False
 
                 Dim resultFound As Boolean = False
@@ -409,6 +413,7 @@ Namespace Model.Log
                 End If
 
                 Return resultFound
+                End SyncLock
             Catch ex As Exception
                 Return False
             End Try
@@ -516,11 +521,11 @@ Namespace Model.Log
                 Dim partNumber As Integer = 0
 
                 For Each str As String In splitList
-                    ' partNumber starts at 0 and the loop stops only once it exceeds
-                    ' maxCountParts. Parts "Part 0" through "Part maxCountParts" are therefore
-                    ' written, so up to maxCountParts + 1 entries. With the clamp at 9 that is at
-                    ' most 10 entries, and any remaining text is dropped.
-                    If partNumber > maxCountParts Then Exit For
+                    ' partNumber starts at 0 and the loop stops once it reaches
+                    ' maxCountParts. Parts "Part 0" through "Part maxCountParts - 1" are therefore
+                    ' written, so up to maxCountParts entries. With the clamp at 9 that is at
+                    ' most 9 entries, and any remaining text is dropped.
+                    If partNumber >= maxCountParts Then Exit For
                     ' The 50 ms pause is taken between parts only, not before the first.
                     If partNumber > 0 Then System.Threading.Thread.Sleep(50)
                     str = String.Format("Part {0}", partNumber) + vbNewLine + str
@@ -762,6 +767,10 @@ Namespace Model.Log
 			Catch ex As Exception
 			Finally
 				If outlook IsNot Nothing Then
+					Try
+						outlook.GetType().InvokeMember("Quit", Reflection.BindingFlags.InvokeMethod, Nothing, outlook, Nothing)
+					Catch ex As Exception
+					End Try
 					' The COM reference is released even when reading the version threw.
 					Marshal.ReleaseComObject(outlook)
 				End If
