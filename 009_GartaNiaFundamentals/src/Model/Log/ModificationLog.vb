@@ -77,16 +77,18 @@ Namespace Model.Log
 			End If
 
 			Dim result As GartaNiaDictionary(Of NodeType, ModificationLog) = Nothing
-			If Not reloadProvider Is Nothing Then
-				result = reloadProvider.ModificationLog.LoadAll
-			Else
-				result = provider.ModificationLog.LoadAll
-			End If
-
-			If Not reloadProvider Is Nothing Then
-				reloadProvider.Dispose()
-			End If
-			reloadProvider = Nothing
+			Try
+				If Not reloadProvider Is Nothing Then
+					result = reloadProvider.ModificationLog.LoadAll
+				Else
+					result = provider.ModificationLog.LoadAll
+				End If
+			Finally
+				If Not reloadProvider Is Nothing AndAlso Not reloadProvider Is provider Then
+					reloadProvider.Dispose()
+				End If
+				reloadProvider = Nothing
+			End Try
 			Return result
 		End Function
 		''' <summary>
@@ -105,16 +107,18 @@ Namespace Model.Log
 			End If
 
 			Dim result As ModificationLog = Nothing
-			If Not reloadProvider Is Nothing Then
-				result = reloadProvider.ModificationLog.LoadByNodeType(nodeType)
-			Else
-				result = provider.ModificationLog.LoadByNodeType(nodeType)
-			End If
-
-			If Not reloadProvider Is Nothing Then
-				reloadProvider.Dispose()
-			End If
-			reloadProvider = Nothing
+			Try
+				If Not reloadProvider Is Nothing Then
+					result = reloadProvider.ModificationLog.LoadByNodeType(nodeType)
+				Else
+					result = provider.ModificationLog.LoadByNodeType(nodeType)
+				End If
+			Finally
+				If Not reloadProvider Is Nothing AndAlso Not reloadProvider Is provider Then
+					reloadProvider.Dispose()
+				End If
+				reloadProvider = Nothing
+			End Try
 			Return result
 		End Function
 
