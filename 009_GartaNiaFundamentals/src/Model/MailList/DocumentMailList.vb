@@ -981,7 +981,7 @@ Inherits GartaNiaObject
         SetAttribute(xmlElement, "createdById", CreatedBy)
         SetAttribute(xmlElement, "createdByName", CreatedBy_Name)
         SetAttribute(xmlElement, "summary", Summary)
-        SetAttribute(xmlElement, "identity", IdentityValue)
+        SetAttribute(xmlElement, "identityValue", IdentityValue)
         SetAttribute(xmlElement, "caseNumber", CaseNumber)
         SetAttribute(xmlElement, "caseTitle", CaseTitle)
         SetAttribute(xmlElement, "description", Description)
