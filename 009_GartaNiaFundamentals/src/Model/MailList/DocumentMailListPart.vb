@@ -300,6 +300,7 @@ Public Class DocumentMailListPart
                             currData = GetMailPartsAsString(currentParts, fieldName)
                             If dataFinal.Length > 0 Then dataFinal += ChrW(1)
                             dataFinal += LogEntry.GetLogEntryDataString(pair.Key, prevData, currData)
+                            Exit For
                         End If
                     End If
                 Next
