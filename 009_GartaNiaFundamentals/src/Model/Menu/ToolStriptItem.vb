@@ -185,6 +185,8 @@ Namespace Model.Menu
         item = New ToolStripButton(provider)
       ElseIf currentElement.Name = GetType(ToolStripDropDownButton).Name Then
         item = New ToolStripDropDownButton(provider)
+      Else
+        item = New ToolStripButton(provider)
       End If
       'load properties
       item.Job = DirectCast(GetInteger(currentElement, "job"), Job)
