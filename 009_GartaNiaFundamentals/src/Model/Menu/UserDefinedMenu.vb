@@ -62,7 +62,7 @@ Namespace Model.Menu
         If Me.Provider IsNot Nothing AndAlso Me.Provider.CurrentUser IsNot Nothing Then
           authenticatedUser = Me.Provider.CurrentUser
         End If
-        Return GartaNia.Fundamentals.Label.GetLabelIfIsLabelCutted(_Title.Replace("&", "&&"), UserDefinedMenu.USERDEFINED_MENU_MAX_LENGTH, authenticatedUser)
+        Return GartaNia.Fundamentals.Label.GetLabelIfIsLabelCutted(If(_Title, String.Empty).Replace("&", "&&"), UserDefinedMenu.USERDEFINED_MENU_MAX_LENGTH, authenticatedUser)
       End Get
     End Property
 
