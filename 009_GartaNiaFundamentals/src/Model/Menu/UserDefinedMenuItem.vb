@@ -61,7 +61,7 @@ Namespace Model.Menu
                 End If
                 ' The ampersand is doubled so a menu shows it literally instead of treating it as
                 ' an access-key marker.
-                Return Label.GetLabelIfIsLabelCutted(_Title.Replace("&", "&&"), 18, currentUser)
+                Return Label.GetLabelIfIsLabelCutted(If(_Title, String.Empty).Replace("&", "&&"), 18, currentUser)
             End Get
         End Property
 
