@@ -83,9 +83,9 @@ Namespace Model.Merge
             ' replaced by Meeting_repeat_replacement.
             Dim meetingsPart As String = ExtractMeetingsPart(MergeResult)
 
-            ' The string is empty when the markers are missing or out of order. In that case the
+            ' The placeholder is absent when the markers are missing or out of order. In that case the
             ' template goes straight to the page-level pass.
-            If (Not String.IsNullOrEmpty(meetingsPart)) Then
+            If (MergeResult.Contains(Meeting_repeat_replacement)) Then
                 Dim meetings As String = String.Empty
 
                 Dim meetingMergeProperties = GetMeetingMergeProperties()
