@@ -246,7 +246,7 @@ Public Class EmailMerge : Inherits GartaNiaObject
                 ' as "phrase_12abc", counts as an id and is left out.
                 If Not myNewRegEx1.IsMatch(name) Then
                     Dim metafieldName As String = name.Substring(7)
-                    If j = 0 Then
+                    If String.IsNullOrEmpty(metaFieldList) Then
                         metaFieldList = metafieldName
                     Else
                         metaFieldList = metaFieldList & "," & metafieldName
@@ -282,7 +282,7 @@ Public Class EmailMerge : Inherits GartaNiaObject
                         ' A bare LF becomes CRLF so that FixHtmlText's CRLF-to-<br/> replacement
                         ' also catches it.
                         _OfficeInteraction.mergeValues(index) = _OfficeInteraction.mergeValues(index).Replace(vbLf, vbCrLf)
-                        _OfficeInteraction.mergeValues(index) = _OfficeInteraction.mergeValues(index).Replace(vbCrLf & vbLf, vbCrLf)
+                        _OfficeInteraction.mergeValues(index) = _OfficeInteraction.mergeValues(index).Replace(vbCr & vbCrLf, vbCrLf)
                     End If
                     index = index + 1
                 Loop
@@ -293,7 +293,7 @@ Public Class EmailMerge : Inherits GartaNiaObject
                 Do While index <= _OfficeInteraction.customValues.Length - 1
                     If _OfficeInteraction.customValues(index) IsNot Nothing Then
                         _OfficeInteraction.customValues(index) = _OfficeInteraction.customValues(index).Replace(vbLf, vbCrLf)
-                        _OfficeInteraction.customValues(index) = _OfficeInteraction.customValues(index).Replace(vbCrLf & vbLf, vbCrLf)
+                        _OfficeInteraction.customValues(index) = _OfficeInteraction.customValues(index).Replace(vbCr & vbCrLf, vbCrLf)
                     End If
                     index = index + 1
                 Loop
@@ -309,11 +309,11 @@ Public Class EmailMerge : Inherits GartaNiaObject
             value = value.Replace(">", "&gt;")
             value = value.Replace(vbCrLf, "<br/>")
         End If
-        ' The key is inserted into the pattern unescaped, so characters such as . or ( in it act
-        ' as regex syntax. For example, "[<span class=spelle>name</span>]" matches the key "name".
+        ' The key is escaped before it is inserted into the pattern, so characters such as . or (
+        ' in it match literally. For example, "[<span class=spelle>name</span>]" matches the key "name".
         Dim pattern As String
         ' Allows line breaks and spell-check spans between the brackets and the key
-        pattern = "\[(.)?(\n)?(<span(.|\n){0,5}class=spelle>)?(\n)?" & key & "(\n)?(</span>)?(\n)?\]"
+        pattern = "\[(.)?(\n)?(<span(.|\n){0,5}class=spelle>)?(\n)?" & Regex.Escape(key) & "(\n)?(</span>)?(\n)?\]"
         Try
             Dim myNewRegEx As Regex = New Regex(pattern, RegexOptions.IgnoreCase)
             Dim matchList As MatchCollection = myNewRegEx.Matches(text)
@@ -350,7 +350,7 @@ Public Class EmailMerge : Inherits GartaNiaObject
                 ' Keeps the conditional-comment markers "<!--[if ...]>" and "<![endif]-->". Every
                 ' other leftover tag is deleted.
                 If Not (index >= 4 AndAlso text.Substring(index - 4, 4) = "<!--" AndAlso text.Length > index + m.Value.Length + 1 AndAlso text.Substring(index + m.Value.Length, 1) = ">") Then
-                    If Not (index >= 2 AndAlso text.Substring(index - 2, 2) = "<!" AndAlso text.Length > index + m.Value.Length + 3 AndAlso text.Substring(index + m.Value.Length, 3) = "-->") Then
+                    If Not (index >= 2 AndAlso text.Substring(index - 2, 2) = "<!" AndAlso text.Length >= index + m.Value.Length + 3 AndAlso text.Substring(index + m.Value.Length, 3) = "-->") Then
                         text = String.Concat(text.Substring(0, index), String.Empty, text.Substring(index + m.Value.Length))
                     End If
                 End If
