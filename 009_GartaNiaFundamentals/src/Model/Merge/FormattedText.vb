@@ -254,6 +254,12 @@ Namespace Model.Merge
                                 sourceLines.Insert(currentIndex, linebreakLine)
                                 currentIndex = currentIndex + 1
                             End If
+                        ElseIf i > 0 AndAlso i < textParts.Length - 1 Then
+                            ' An empty part between two breaks still needs its own break.
+                            Dim linebreakLine As FormattedText = containsLinbreak.Clone
+                            linebreakLine.Text = ControlChars.CrLf
+                            sourceLines.Insert(currentIndex, linebreakLine)
+                            currentIndex = currentIndex + 1
                         End If
                     Next
                 End If
