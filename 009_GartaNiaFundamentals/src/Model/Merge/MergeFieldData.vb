@@ -91,6 +91,7 @@ Namespace Model.Merge
       ' stays DocumentOrFile.
       If property_.UseParentFile Then
         _MergeSourceType = MergeSourceType.ParentFile
+        _UseParentFile = True
       End If
 
       Me.SetNameDotSeparatedList(_Path.Split("."))
@@ -486,7 +487,7 @@ Namespace Model.Merge
     ''' becomes ["MyProp1", "Alias"].
     ''' </summary>
     Private Sub CutSourcePrefix()
-      If Me.NameDotSeparatedList(0).Length > 1 Then
+      If Me.NameDotSeparatedList.Length > 1 Then
         Dim index As Integer = _Name.IndexOf(".")
         Me.SetNameDotSeparatedList(_Name.Substring(index + 1).Split("."))
       Else
