@@ -212,7 +212,9 @@ Namespace Model.Merge
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_BuiltInPartiesField) Then
         ' Parties are built from the document's part list, together with the settings carried on
         ' mergeFieldData.
-        mergeFieldData.SetValue(Me.GetBuilInPartiesString(mergeFieldData, Document.PartList), MergeValueType.Normal)
+        If _Document IsNot Nothing Then
+          mergeFieldData.SetValue(Me.GetBuilInPartiesString(mergeFieldData, Document.PartList), MergeValueType.Normal)
+        End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Shared_UserIdentity) Then
         ' The identity string depends only on sourceType. No document or file check is made before
         ' it.
@@ -230,7 +232,7 @@ Namespace Model.Merge
         End If
 
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.File_TitleWithNumber) Then
-        If ModelFile IsNot Nothing Then
+        If ModelFile IsNot Nothing AndAlso ModelFile.FileType() IsNot Nothing Then
           ' Title and number are combined by the file type's DisplayNamePattern, so the result
           ' follows the pattern configured for each file type.
           mergeFieldData.SetValue(HierachyItems.Organization.OUItemNameFormatter.GetFileName(ModelFile.Title, ModelFile.Number, ModelFile.FileType().DisplayNamePattern), MergeValueType.Normal)
@@ -681,195 +683,207 @@ Namespace Model.Merge
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByAccountName) Then
         ' From here on, the document fields read the user objects CreatedByUser and
         ' LastEditedByUser rather than the display-name strings used above.
-        If Me.Document.CreatedByUser IsNot Nothing Then
+        If Me.Document IsNot Nothing AndAlso Me.Document.CreatedByUser IsNot Nothing Then
           mergeFieldData.SetValue(Me.Document.CreatedByUser.DisplayName, MergeValueType.Normal)
         End If
 
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByAccountEmail) Then
-        If (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.PrimaryEmailAddress IsNot Nothing) Then
+        If (Me.Document IsNot Nothing) AndAlso (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.PrimaryEmailAddress IsNot Nothing) Then
           mergeFieldData.SetValue(Me.Document.CreatedByUser.PrimaryEmailAddress.Address, MergeValueType.Normal)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByAccountPhone) Then
-        If (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.PrimaryPhoneNumber IsNot Nothing) Then
+        If (Me.Document IsNot Nothing) AndAlso (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.PrimaryPhoneNumber IsNot Nothing) Then
           mergeFieldData.SetValue(Me.Document.CreatedByUser.PrimaryPhoneNumber.PhoneNumber, MergeValueType.Normal)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByAccountAddress) Then
-        If (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.PrimaryAddress IsNot Nothing) Then
+        If (Me.Document IsNot Nothing) AndAlso (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.PrimaryAddress IsNot Nothing) Then
           mergeFieldData.SetValue(Me.Document.CreatedByUser.PrimaryAddress.Street, MergeValueType.Normal)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByAccountZip) Then
-        If (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.PrimaryAddress IsNot Nothing) Then
+        If (Me.Document IsNot Nothing) AndAlso (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.PrimaryAddress IsNot Nothing) Then
           mergeFieldData.SetValue(Me.Document.CreatedByUser.PrimaryAddress.ZipCode, MergeValueType.Normal)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByAccountCity) Then
-        If (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.PrimaryAddress IsNot Nothing) Then
+        If (Me.Document IsNot Nothing) AndAlso (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.PrimaryAddress IsNot Nothing) Then
           mergeFieldData.SetValue(Me.Document.CreatedByUser.PrimaryAddress.City, MergeValueType.Normal)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByAccountRegion) Then
-        If (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.PrimaryAddress IsNot Nothing) Then
+        If (Me.Document IsNot Nothing) AndAlso (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.PrimaryAddress IsNot Nothing) Then
           mergeFieldData.SetValue(Me.Document.CreatedByUser.PrimaryAddress.Region, MergeValueType.Normal)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByAccountCountry) Then
-        If (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.PrimaryAddress IsNot Nothing) Then
+        If (Me.Document IsNot Nothing) AndAlso (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.PrimaryAddress IsNot Nothing) Then
           mergeFieldData.SetValue(Me.Document.CreatedByUser.PrimaryAddress.Country, MergeValueType.Normal)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByAccountInitials) Then
-        If Me.Document.CreatedByUser IsNot Nothing Then
+        If Me.Document IsNot Nothing AndAlso Me.Document.CreatedByUser IsNot Nothing Then
           mergeFieldData.SetValue(Me.Document.CreatedByUser.Initials, MergeValueType.Normal)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_LastEditedByAccountInitials) Then
-        If Me.Document.LastEditedByUser IsNot Nothing Then
+        If Me.Document IsNot Nothing AndAlso Me.Document.LastEditedByUser IsNot Nothing Then
           mergeFieldData.SetValue(Me.Document.LastEditedByUser.Initials, MergeValueType.Normal)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByAccountAccount) Then
-        If Me.Document.CreatedByUser IsNot Nothing Then
+        If Me.Document IsNot Nothing AndAlso Me.Document.CreatedByUser IsNot Nothing Then
           mergeFieldData.SetValue(Me.Document.CreatedByUser.Account, MergeValueType.Normal)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByAccountDomain) Then
-        If Me.Document.CreatedByUser IsNot Nothing Then
+        If Me.Document IsNot Nothing AndAlso Me.Document.CreatedByUser IsNot Nothing Then
           mergeFieldData.SetValue(Me.Document.CreatedByUser.Domain, MergeValueType.Normal)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByAccountFirstname) Then
-        If Me.Document.CreatedByUser IsNot Nothing Then
+        If Me.Document IsNot Nothing AndAlso Me.Document.CreatedByUser IsNot Nothing Then
           mergeFieldData.SetValue(Me.Document.CreatedByUser.FirstName, MergeValueType.Normal)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByAccountLastname) Then
-        If Me.Document.CreatedByUser IsNot Nothing Then
+        If Me.Document IsNot Nothing AndAlso Me.Document.CreatedByUser IsNot Nothing Then
           mergeFieldData.SetValue(Me.Document.CreatedByUser.LastName, MergeValueType.Normal)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByAccountDescription) Then
-        If Me.Document.CreatedByUser IsNot Nothing Then
+        If Me.Document IsNot Nothing AndAlso Me.Document.CreatedByUser IsNot Nothing Then
           mergeFieldData.SetValue(Me.Document.CreatedByUser.Description, MergeValueType.Normal)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByAccountOffice) Then
-        If Me.Document.CreatedByUser IsNot Nothing Then
+        If Me.Document IsNot Nothing AndAlso Me.Document.CreatedByUser IsNot Nothing Then
           mergeFieldData.SetValue(Me.Document.CreatedByUser.Office, MergeValueType.Normal)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByAccountTitle) Then
-        If Me.Document.CreatedByUser IsNot Nothing Then
+        If Me.Document IsNot Nothing AndAlso Me.Document.CreatedByUser IsNot Nothing Then
           mergeFieldData.SetValue(Me.Document.CreatedByUser.Title, MergeValueType.Normal)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByAccountDepartment) Then
-        If Me.Document.CreatedByUser IsNot Nothing Then
+        If Me.Document IsNot Nothing AndAlso Me.Document.CreatedByUser IsNot Nothing Then
           mergeFieldData.SetValue(Me.Document.CreatedByUser.Department, MergeValueType.Normal)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByAccountCompany) Then
         ' Company is checked for Nothing before it is written.
-        If (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Company IsNot Nothing) Then
+        If (Me.Document IsNot Nothing) AndAlso (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Company IsNot Nothing) Then
           mergeFieldData.SetValue(Me.Document.CreatedByUser.Company, MergeValueType.Normal)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByAccountManagerName) Then
-        If (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) Then
+        If (Me.Document IsNot Nothing) AndAlso (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) Then
           mergeFieldData.SetValue(Me.Document.CreatedByUser.Manager.DisplayName, MergeValueType.Normal)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByAccountManagerEmail) Then
-        If (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager.PrimaryEmailAddress IsNot Nothing) Then
+        If (Me.Document IsNot Nothing) AndAlso (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager.PrimaryEmailAddress IsNot Nothing) Then
           mergeFieldData.SetValue(Me.Document.CreatedByUser.Manager.PrimaryEmailAddress.Address, MergeValueType.Normal)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByAccountManagerPhone) Then
-        If (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager.PrimaryPhoneNumber IsNot Nothing) Then
+        If (Me.Document IsNot Nothing) AndAlso (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager.PrimaryPhoneNumber IsNot Nothing) Then
           mergeFieldData.SetValue(Me.Document.CreatedByUser.Manager.PrimaryPhoneNumber.PhoneNumber, MergeValueType.Normal)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByAccountManagerAddress) Then
-        If (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager.PrimaryAddress IsNot Nothing) Then
+        If (Me.Document IsNot Nothing) AndAlso (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager.PrimaryAddress IsNot Nothing) Then
           mergeFieldData.SetValue(Me.Document.CreatedByUser.Manager.PrimaryAddress.Street, MergeValueType.Normal)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByAccountManagerZip) Then
-        If (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager.PrimaryAddress IsNot Nothing) Then
+        If (Me.Document IsNot Nothing) AndAlso (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager.PrimaryAddress IsNot Nothing) Then
           mergeFieldData.SetValue(Me.Document.CreatedByUser.Manager.PrimaryAddress.ZipCode, MergeValueType.Normal)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByAccountManagerCity) Then
-        If (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager.PrimaryAddress IsNot Nothing) Then
+        If (Me.Document IsNot Nothing) AndAlso (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager.PrimaryAddress IsNot Nothing) Then
           mergeFieldData.SetValue(Me.Document.CreatedByUser.Manager.PrimaryAddress.City, MergeValueType.Normal)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByAccountManagerRegion) Then
-        If (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager.PrimaryAddress IsNot Nothing) Then
+        If (Me.Document IsNot Nothing) AndAlso (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager.PrimaryAddress IsNot Nothing) Then
           mergeFieldData.SetValue(Me.Document.CreatedByUser.Manager.PrimaryAddress.Region, MergeValueType.Normal)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByAccountManagerCountry) Then
-        If (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager.PrimaryAddress IsNot Nothing) Then
+        If (Me.Document IsNot Nothing) AndAlso (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager.PrimaryAddress IsNot Nothing) Then
           mergeFieldData.SetValue(Me.Document.CreatedByUser.Manager.PrimaryAddress.Country, MergeValueType.Normal)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByAccountManagerInitials) Then
-        If (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) Then
+        If (Me.Document IsNot Nothing) AndAlso (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) Then
           mergeFieldData.SetValue(Me.Document.CreatedByUser.Manager.Initials, MergeValueType.Normal)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_LastEditedByAccountManagerInitials) Then
-        If (Me.Document.LastEditedByUser IsNot Nothing) AndAlso (Me.Document.LastEditedByUser.Manager IsNot Nothing) Then
+        If (Me.Document IsNot Nothing) AndAlso (Me.Document.LastEditedByUser IsNot Nothing) AndAlso (Me.Document.LastEditedByUser.Manager IsNot Nothing) Then
           mergeFieldData.SetValue(Me.Document.LastEditedByUser.Manager.Initials, MergeValueType.Normal)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByAccountManagerAccount) Then
-        If (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) Then
+        If (Me.Document IsNot Nothing) AndAlso (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) Then
           mergeFieldData.SetValue(Me.Document.CreatedByUser.Manager.Account, MergeValueType.Normal)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByAccountManagerDomain) Then
-        If (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) Then
+        If (Me.Document IsNot Nothing) AndAlso (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) Then
           mergeFieldData.SetValue(Me.Document.CreatedByUser.Manager.Domain, MergeValueType.Normal)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByAccountManagerFirstname) Then
-        If (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) Then
+        If (Me.Document IsNot Nothing) AndAlso (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) Then
           mergeFieldData.SetValue(Me.Document.CreatedByUser.Manager.FirstName, MergeValueType.Normal)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByAccountManagerLastname) Then
-        If (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) Then
+        If (Me.Document IsNot Nothing) AndAlso (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) Then
           mergeFieldData.SetValue(Me.Document.CreatedByUser.Manager.LastName, MergeValueType.Normal)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByAccountManagerDescription) Then
-        If (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) Then
+        If (Me.Document IsNot Nothing) AndAlso (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) Then
           mergeFieldData.SetValue(Me.Document.CreatedByUser.Manager.Description, MergeValueType.Normal)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByAccountManagerOffice) Then
-        If (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) Then
+        If (Me.Document IsNot Nothing) AndAlso (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) Then
           mergeFieldData.SetValue(Me.Document.CreatedByUser.Manager.Office, MergeValueType.Normal)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByAccountManagerTitle) Then
-        If (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) Then
+        If (Me.Document IsNot Nothing) AndAlso (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) Then
           mergeFieldData.SetValue(Me.Document.CreatedByUser.Manager.Title, MergeValueType.Normal)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByAccountManagerDepartment) Then
-        If (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) Then
+        If (Me.Document IsNot Nothing) AndAlso (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) Then
           mergeFieldData.SetValue(Me.Document.CreatedByUser.Manager.Department, MergeValueType.Normal)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByAccountManagerCompany) Then
-        If (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) Then
+        If (Me.Document IsNot Nothing) AndAlso (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) Then
           mergeFieldData.SetValue(Me.Document.CreatedByUser.Manager.Company, MergeValueType.Normal)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByAddress) Then
         ' The address, phone and e-mail fields below pass the user and AliasType to the helpers.
         ' The manager variants check the user and the manager first.
-        FillWithAddressOtherType(mergeFieldData, Me.Document.CreatedByUser, mergeFieldData.AliasType, mergeFieldData.PartTableId())
+        If Me.Document IsNot Nothing Then
+          FillWithAddressOtherType(mergeFieldData, Me.Document.CreatedByUser, mergeFieldData.AliasType, mergeFieldData.PartTableId())
+        End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByManagerAddress) Then
-        If (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) Then
+        If (Me.Document IsNot Nothing) AndAlso (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) Then
           FillWithAddressOtherType(mergeFieldData, Me.Document.CreatedByUser.Manager, mergeFieldData.AliasType, mergeFieldData.PartTableId())
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_LastEditedByAddress) Then
-        FillWithAddressOtherType(mergeFieldData, Me.Document.LastEditedByUser, mergeFieldData.AliasType, mergeFieldData.PartTableId())
+        If Me.Document IsNot Nothing Then
+          FillWithAddressOtherType(mergeFieldData, Me.Document.LastEditedByUser, mergeFieldData.AliasType, mergeFieldData.PartTableId())
+        End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_LastEditedByManagerAddress) Then
-        If (Me.Document.LastEditedByUser IsNot Nothing) AndAlso (Me.Document.LastEditedByUser.Manager IsNot Nothing) Then
+        If (Me.Document IsNot Nothing) AndAlso (Me.Document.LastEditedByUser IsNot Nothing) AndAlso (Me.Document.LastEditedByUser.Manager IsNot Nothing) Then
           FillWithAddressOtherType(mergeFieldData, Me.Document.LastEditedByUser.Manager, mergeFieldData.AliasType, mergeFieldData.PartTableId())
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByPhone) Then
-        FillBuiltInMergeFieldWithPhone(mergeFieldData, Me.Document.CreatedByUser, mergeFieldData.AliasType)
+        If Me.Document IsNot Nothing Then
+          FillBuiltInMergeFieldWithPhone(mergeFieldData, Me.Document.CreatedByUser, mergeFieldData.AliasType)
+        End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByManagerPhone) Then
-        If (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) Then
+        If (Me.Document IsNot Nothing) AndAlso (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) Then
           FillBuiltInMergeFieldWithPhone(mergeFieldData, Me.Document.CreatedByUser.Manager, mergeFieldData.AliasType)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_LastEditedByPhone) Then
-        FillBuiltInMergeFieldWithPhone(mergeFieldData, Me.Document.LastEditedByUser, mergeFieldData.AliasType)
+        If Me.Document IsNot Nothing Then
+          FillBuiltInMergeFieldWithPhone(mergeFieldData, Me.Document.LastEditedByUser, mergeFieldData.AliasType)
+        End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_LastEditedByManagerPhone) Then
-        If (Me.Document.LastEditedByUser IsNot Nothing) AndAlso (Me.Document.LastEditedByUser.Manager IsNot Nothing) Then
+        If (Me.Document IsNot Nothing) AndAlso (Me.Document.LastEditedByUser IsNot Nothing) AndAlso (Me.Document.LastEditedByUser.Manager IsNot Nothing) Then
           FillBuiltInMergeFieldWithPhone(mergeFieldData, Me.Document.LastEditedByUser.Manager, mergeFieldData.AliasType)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByEMail) Then
-        FillBuiltInMergeFieldWithEMail(mergeFieldData, Me.Document.CreatedByUser, mergeFieldData.AliasType)
+        If Me.Document IsNot Nothing Then
+          FillBuiltInMergeFieldWithEMail(mergeFieldData, Me.Document.CreatedByUser, mergeFieldData.AliasType)
+        End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_CreatedByManagerEMail) Then
-        If (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) Then
+        If (Me.Document IsNot Nothing) AndAlso (Me.Document.CreatedByUser IsNot Nothing) AndAlso (Me.Document.CreatedByUser.Manager IsNot Nothing) Then
           FillBuiltInMergeFieldWithEMail(mergeFieldData, Me.Document.CreatedByUser.Manager, mergeFieldData.AliasType)
         End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_LastEditedByEMail) Then
-        FillBuiltInMergeFieldWithEMail(mergeFieldData, Me.Document.LastEditedByUser, mergeFieldData.AliasType)
+        If Me.Document IsNot Nothing Then
+          FillBuiltInMergeFieldWithEMail(mergeFieldData, Me.Document.LastEditedByUser, mergeFieldData.AliasType)
+        End If
       ElseIf (builtInField = MicrosoftOfficeProperty.GartaniaBuiltInField.Document_LastEditedByManagerEMail) Then
-        If (Me.Document.LastEditedByUser IsNot Nothing) AndAlso (Me.Document.LastEditedByUser.Manager IsNot Nothing) Then
+        If (Me.Document IsNot Nothing) AndAlso (Me.Document.LastEditedByUser IsNot Nothing) AndAlso (Me.Document.LastEditedByUser.Manager IsNot Nothing) Then
           FillBuiltInMergeFieldWithEMail(mergeFieldData, Me.Document.LastEditedByUser.Manager, mergeFieldData.AliasType)
         End If
         '************************************************
