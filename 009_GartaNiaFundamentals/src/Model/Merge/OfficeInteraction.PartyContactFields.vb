@@ -202,7 +202,7 @@ Namespace Model.Merge
         End Sub
 
         Private Sub FillBuiltInMergeFieldWithPhone(mergeFieldData As MergeFieldData, user As Users.User, phoneAlias As String)
-            If Not String.IsNullOrEmpty(phoneAlias) Then
+            If user IsNot Nothing AndAlso Not String.IsNullOrEmpty(phoneAlias) Then
                 Dim phoneList As GartaNiaObjectList(Of Users.Phone) = user.Phones
                 FillBuiltInMergeFieldWithPhone(mergeFieldData, phoneAlias, phoneList, TableId.Users)
             End If
