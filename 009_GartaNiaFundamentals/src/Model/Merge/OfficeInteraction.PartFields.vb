@@ -318,7 +318,7 @@ Namespace Model.Merge
                 ElseIf MergeFieldData.PartType = TableId.CompanyRelation Then
                     If part.PartTableId = TableId.Contact Then
                         Dim company As AddressBook.Company = DirectCast(part, PersonPart).PrimaryCompany
-                        Return ContactDesignCollection(company.ContactTypeId, NodeType.Company)
+                        If company IsNot Nothing Then Return ContactDesignCollection(company.ContactTypeId, NodeType.Company)
                     ElseIf part.PartTableId = TableId.Company Then
                         Dim company As AddressBook.Company = DirectCast(part, CompanyPart)(True)
                         Return ContactDesignCollection(company.ContactTypeId, NodeType.Company)
