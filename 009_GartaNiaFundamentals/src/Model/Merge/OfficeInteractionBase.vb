@@ -469,7 +469,7 @@ Namespace Model.Merge
                     value = GetFormulaFieldValue(field.Name, customData, GetNewDesignCollectionByObjectType(objectType), objectDocument, objectFile, objectContact, showDisplayValue)
                 End If
                 If Not String.IsNullOrEmpty(pattern) Then
-                    Dim cultureInfo As New CultureInfo(cultureName)
+                    Dim cultureInfo As CultureInfo = If(String.IsNullOrEmpty(cultureName), System.Globalization.CultureInfo.CurrentCulture, New CultureInfo(cultureName))
                     If Not String.IsNullOrEmpty(value) Then
                         ' The formula result is parsed with the current culture before the pattern
                         ' is applied. Example: "1234.5" with pattern "0.00" gives "1234.50".
