@@ -47,7 +47,7 @@ Public Class Condition
         Dim result As New GartaNiaObjectList(Of Condition)
         result.Add(New Condition(provider, Condition.OperandType.Equal, Label.GetLabel("@MetaForm_Equal", provider)))
         result.Add(New Condition(provider, Condition.OperandType.Less, Label.GetLabel("@metaforms_lessthan", provider)))
-        result.Add(New Condition(provider, Condition.OperandType.More, Label.GetLabel("@metaforms_morethan")))
+        result.Add(New Condition(provider, Condition.OperandType.More, Label.GetLabel("@metaforms_morethan", provider)))
         result.Add(New Condition(provider, Condition.OperandType.LessEqual, Label.GetLabel("@metaforms_lessthanorequal", provider)))
         result.Add(New Condition(provider, Condition.OperandType.MoreEqaul, Label.GetLabel("@metaforms_morethanorequal", provider)))
         result.Add(New Condition(provider, Condition.OperandType.NotEqual, Label.GetLabel("@metaforms_notequal", provider)))
