@@ -394,12 +394,15 @@ Namespace Model.MetaForms
           If TypeOf provider Is GartaNia.Fundamentals.Model.Providers.WebService.Provider Then
             cp = CType(provider, GartaNia.Fundamentals.Model.Providers.WebService.Provider).Clone
           End If
-          If cp IsNot Nothing Then
-            _ResponsibleFormField = cp.MetaForms_Field.LoadResponsibleField()
-          Else
-            _ResponsibleFormField = provider.MetaForms_Field.LoadResponsibleField
-          End If
-          If cp IsNot Nothing Then cp.Dispose()
+          Try
+            If cp IsNot Nothing Then
+              _ResponsibleFormField = cp.MetaForms_Field.LoadResponsibleField()
+            Else
+              _ResponsibleFormField = provider.MetaForms_Field.LoadResponsibleField
+            End If
+          Finally
+            If cp IsNot Nothing Then cp.Dispose()
+          End Try
           cp = Nothing
         End If
         Return _ResponsibleFormField
@@ -1157,12 +1160,15 @@ Namespace Model.MetaForms
         cp = CType(provider, GartaNia.Fundamentals.Model.Providers.WebService.Provider).Clone
       End If
       Dim fieldList As GartaNiaObjectList(Of Field) = Nothing
-      If cp IsNot Nothing Then
-        fieldList = cp.MetaForms_Field.LoadByFormId(formId)
-      Else
-        fieldList = provider.MetaForms_Field.LoadByFormId(formId)
-      End If
-      If cp IsNot Nothing Then cp.Dispose()
+      Try
+        If cp IsNot Nothing Then
+          fieldList = cp.MetaForms_Field.LoadByFormId(formId)
+        Else
+          fieldList = provider.MetaForms_Field.LoadByFormId(formId)
+        End If
+      Finally
+        If cp IsNot Nothing Then cp.Dispose()
+      End Try
       cp = Nothing
       Return fieldList
     End Function
@@ -1336,7 +1342,7 @@ Namespace Model.MetaForms
       Dim explorerViewDedicatedFieldList As New GartaNiaObjectList(Of Field)
 
       For Each field As Field In LoadExplorerViewDedicatedFields(provider)
-        If loadFieldList.Contains(field.Name) Then
+        If loadFieldList.Contains(field.Name.ToLower) Then
           explorerViewDedicatedFieldList.Add(field)
         End If
       Next
@@ -1661,8 +1667,7 @@ Namespace Model.MetaForms
             Dim xmlElement As System.Xml.XmlElement = TryCast(xmlNode, System.Xml.XmlElement)
             If Not xmlElement Is Nothing Then
               ' The field data sits in the wrapper's first child, which is cast to XmlElement. The
-              ' optional flags below are read from the wrapper element itself, not from that
-              ' child.
+              ' optional flags below are read from that child as well.
               Dim currentElement As System.Xml.XmlElement = CType(xmlElement.FirstChild, System.Xml.XmlElement)
               If Not currentElement Is Nothing Then
                 Dim result As New Field(provider)
@@ -1682,18 +1687,18 @@ Namespace Model.MetaForms
                   .LastEditedBy_Id = GetInteger(currentElement, "lastEditedById")
                   .LastEditedBy_Name = GetString(currentElement, "lastEditedByName")
 
-                  If xmlElement.HasAttribute("fieldTextType") Then .FieldTextType = GetInteger(xmlElement, "fieldTextType")
-                  If xmlElement.HasAttribute("useInDocumentArchiving") Then .UseInDocumentArchiving = GetBoolean(xmlElement, "useInDocumentArchiving")
-                  If xmlElement.HasAttribute("useInProjectsArchiving") Then .UseInProjectsArchiving = GetBoolean(xmlElement, "useInProjectsArchiving")
-                  If xmlElement.HasAttribute("useInContactsArchiving") Then .UseInContactsArchiving = GetBoolean(xmlElement, "useInContactsArchiving")
-                  If xmlElement.HasAttribute("description") Then .Description = GetString(xmlElement, "description")
+                  If currentElement.HasAttribute("fieldTextType") Then .FieldTextType = GetInteger(currentElement, "fieldTextType")
+                  If currentElement.HasAttribute("useInDocumentArchiving") Then .UseInDocumentArchiving = GetBoolean(currentElement, "useInDocumentArchiving")
+                  If currentElement.HasAttribute("useInProjectsArchiving") Then .UseInProjectsArchiving = GetBoolean(currentElement, "useInProjectsArchiving")
+                  If currentElement.HasAttribute("useInContactsArchiving") Then .UseInContactsArchiving = GetBoolean(currentElement, "useInContactsArchiving")
+                  If currentElement.HasAttribute("description") Then .Description = GetString(currentElement, "description")
                   .Values = GartaNiaObjectList(Of Value).FromXml(provider.MetaForms_Value, currentElement, "values")
                   Try
                     .Properties = GartaNiaObjectList(Of PropertySelection).FromXml(provider.MetaForms_PropertySelection, currentElement, "properties")
                   Catch ex As Exception
                   End Try
-                  If xmlElement.HasAttribute("fieldTextType") Then .FieldTextType = GetInteger(xmlElement, "fieldTextType")
-                  If xmlElement.HasAttribute("useInSearch") Then .UseInSearch = GetBoolean(xmlElement, "useInSearch")
+                  If currentElement.HasAttribute("fieldTextType") Then .FieldTextType = GetInteger(currentElement, "fieldTextType")
+                  If currentElement.HasAttribute("useInSearch") Then .UseInSearch = GetBoolean(currentElement, "useInSearch")
                 End With
                 Return result
               End If
