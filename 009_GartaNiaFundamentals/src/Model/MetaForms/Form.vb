@@ -522,9 +522,8 @@ Namespace Model.MetaForms
                 ' yet, so an already filled list is never overwritten.
                 If value IsNot Nothing AndAlso value.Count > 0 Then
                     If _CustomFields Is Nothing OrElse _CustomFields.Count = 0 Then
-                        ' A new list is created here only for a saved form, one whose FormId is
-                        ' greater than 0.
-                        If _CustomFields Is Nothing And FormId > 0 Then
+                        ' A new list is created here when none is held yet.
+                        If _CustomFields Is Nothing Then
                             _CustomFields = New GartaNiaObjectList(Of Field)()
                         End If
                         _CustomFields.AddRange(value.Values)
