@@ -399,7 +399,7 @@ Namespace Model.MicrosoftOfficeProperty
       End If
 
       parentElement.AppendChild(currentElement)
-
+      Return currentElement
     End Function
 #End Region
 
