@@ -517,8 +517,8 @@ Public Class Document
 
 		doc.OutlookItemKind = OutlookItemKind
 
-		' Derived from NodeType, not from the IsShortCut property or ExtendedNodeType.
-		doc.IsShortcut = (Me.NodeType = Enums.NodeType.DocumentShortcut)
+		' Taken from the IsShortCut property, or from NodeType as read from the node's XML.
+		doc.IsShortcut = IsShortCut OrElse Me.NodeType = Enums.NodeType.DocumentShortcut
 
 		doc.AgendaItemId = AgendaItemId
 		doc.Locked = Locked
