@@ -54,7 +54,7 @@ Public Class File
         If file.Provider Is Nothing Then Throw New ArgumentNullException(NameOf(file.Provider))
 
         Dim newFile As New File(file.Provider)
-        newFile.FileId = file.Id
+        newFile.Id = file.Id
         newFile.Parent = file.RefNodeId
         newFile.ParentNodeType = file.NodeType
         ' The record has a single Title, which fills both Name and Title.
