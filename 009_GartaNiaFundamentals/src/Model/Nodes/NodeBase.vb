@@ -306,7 +306,17 @@ Namespace Model.Nodes
                             Dim ty = ExtendedNodeType
                             If ty = NodeType.FileShortCut Then ty = NodeType.FileShortCut
                             ''
-                            If (Permission.AdministrativeFunction.HasPermission(Me.Provider.Clone, Me.Provider.UserId, [Function].Explorer_ChangeColumnsManually)) Then ExplorerViewUserRelation = GetRelationForUserAndNode(Me.Provider.Clone, Me.Provider.CurrentUser.UserId, Me.Id, ty)
+                            Dim permissionProvider As Provider = DirectCast(Me.Provider.Clone, Provider)
+                            Dim relationProvider As Provider = Nothing
+                            Try
+                                If (Permission.AdministrativeFunction.HasPermission(permissionProvider, Me.Provider.UserId, [Function].Explorer_ChangeColumnsManually)) Then
+                                    relationProvider = DirectCast(Me.Provider.Clone, Provider)
+                                    ExplorerViewUserRelation = GetRelationForUserAndNode(relationProvider, Me.Provider.CurrentUser.UserId, Me.Id, ty)
+                                End If
+                            Finally
+                                If permissionProvider IsNot Nothing Then permissionProvider.Dispose()
+                                If relationProvider IsNot Nothing Then relationProvider.Dispose()
+                            End Try
                             ' A stored relation wins only when it names a positive view id that
                             ' CheckColumnView accepts for this node type. A relation to a view
                             ' that cannot be loaded, or is not allowed here, falls through to the
@@ -765,7 +775,7 @@ NoColumnView:
             Else
                 Result = provider.NodeBase.GetTreePath(parentId, parentType, nodeType)
             End If
-            If Provider1 IsNot Nothing Then
+            If Provider1 IsNot Nothing AndAlso Provider1 IsNot provider Then
                 Provider1.Dispose()
             End If
             Provider1 = Nothing
