@@ -12,7 +12,7 @@ Namespace Model.Nodes
         Inherits NodeBase
         Friend Sub New(ByVal provider As Provider)
             MyBase.New(provider)
-            Me.NodeType = NodeType.NoteTypeNode
+            Me.NodeType = NodeType.NoteType
         End Sub
         ''' <summary>
         ''' Returns a node with only the provider and node type set. The caller fills Id and Name. A
