@@ -599,16 +599,18 @@ Namespace Model
 
       Dim noteExists As Boolean = False
 
-      If tempProvider IsNot Nothing Then
-        noteExists = tempProvider.Note.HasNotes(recordId, tableId)
-      Else
-        noteExists = provider.Note.HasNotes(recordId, tableId)
-      End If
-
-      If tempProvider IsNot Nothing Then
-        tempProvider.Dispose()
-      End If
-      tempProvider = Nothing
+      Try
+        If tempProvider IsNot Nothing Then
+          noteExists = tempProvider.Note.HasNotes(recordId, tableId)
+        Else
+          noteExists = provider.Note.HasNotes(recordId, tableId)
+        End If
+      Finally
+        If tempProvider IsNot Nothing AndAlso tempProvider IsNot provider Then
+          tempProvider.Dispose()
+        End If
+        tempProvider = Nothing
+      End Try
 
       Return noteExists
 
