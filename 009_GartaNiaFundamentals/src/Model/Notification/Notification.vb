@@ -337,8 +337,10 @@ Namespace Model.Notification
             End Set
 
             Get
-                ' Reads CreatedBy.DisplayName, not the stored field, so CreatedBy must be set
-                ' before this getter is used; on Nothing it throws NullReferenceException.
+                ' Reads CreatedBy.DisplayName when CreatedBy is set, otherwise the stored field.
+                If CreatedBy Is Nothing Then
+                    Return _CreatedBy_DisplayName
+                End If
                 Return CreatedBy.DisplayName
             End Get
         End Property
@@ -1096,8 +1098,9 @@ Namespace Model.Notification
         Public Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As XmlElement) As Notification
 
             Dim result As New Notification(provider)
-            ' Only GeneralNotification, SubscriptionNotification, TaskNotification and
-            ' DocumentFlowNotification get a subclass instance and their extra attributes read.
+            ' Only GeneralNotification, SubscriptionNotification, TaskNotification,
+            ' InvoiceApprovalNotification and DocumentFlowNotification get a subclass instance and
+            ' their extra attributes read.
             ' Any other type value yields a plain Notification, and its Type is still set from the
             ' attribute below.
             Dim elementType As NotificationType = CType(SerializableObject.GetInteger(currentElement, "type"), NotificationType)
@@ -1106,7 +1109,7 @@ Namespace Model.Notification
                 DirectCast(result, GeneralNotification).GeneralNotificationTypeId = SerializableObject.GetInteger(currentElement, "generalNotificationTypeId")
             ElseIf elementType = NotificationType.SubscriptionNotification Then
                 result = New SubscriptionNotification(provider)
-            ElseIf elementType = NotificationType.TaskNotification Or elementType = NotificationType.DocumentFlowNotification Then
+            ElseIf elementType = NotificationType.TaskNotification Or elementType = NotificationType.InvoiceApprovalNotification Or elementType = NotificationType.DocumentFlowNotification Then
                 result = New TaskNotification(provider)
                 Dim taskNotification As TaskNotification = DirectCast(result, TaskNotification)
                 taskNotification.ActualWork = SerializableObject.GetDouble(currentElement, "actualWork")
