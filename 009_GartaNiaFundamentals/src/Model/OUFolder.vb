@@ -238,7 +238,7 @@ Public Class OUFolder
             Throw New ArgumentNullException(NameOf(provider))
         End If
 
-        If moveToId <= 0 Then
+        If ouFolderId <= 0 Then
             Throw New ArgumentOutOfRangeException("ouFolderId", "Parameter must be greater than zero")
         End If
         If moveToId <= 0 Then
