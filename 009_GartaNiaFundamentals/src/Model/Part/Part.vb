@@ -689,6 +689,7 @@ Namespace Model.Part
             End If
             SetAttribute(currentElement, "modificationDate", ModificationDate)
             parentElement.AppendChild(currentElement)
+            Return currentElement
 
         End Function
 
@@ -1035,6 +1036,7 @@ Namespace Model.Part
             SetAttribute(currentElement, "modificationDate", ModificationDate)
             SetAttribute(currentElement, "localization", Localization)
             parentElement.AppendChild(currentElement)
+            Return currentElement
 
         End Function
 
@@ -1122,7 +1124,7 @@ Namespace Model.Part
 
                         resultPart = New CompanyPart(provider)
                         With CType(resultPart, CompanyPart)
-                            If parentElement.Attributes("disabled") IsNot Nothing Then _
+                            If parentElement.Attributes("addressBookId") IsNot Nothing Then _
                                 .AddressBookId = GetInteger(parentElement, "addressBookId")
                             ' contactPersonsCount is optional; any failure reading it leaves the
                             ' default.
@@ -1698,11 +1700,14 @@ Namespace Model.Part
                 Dim currentPart As Part = partsForCopyToParentFile(i)
 
                 If currentPart IsNot Nothing Then
-                    ' Built-in parts, with FormFieldId zero or below, are removed when any Ask
-                    ' picker is the OrganizationalUnit built-in field. Other parts are matched by
+                    ' Built-in parts, with FormFieldId zero or below, are removed when an Ask
+                    ' picker is the built-in field they map to: Distribution for the Identity
+                    ' field, OrganizationalUnit otherwise. Other parts are matched by
                     ' comparing the picker's BaseFieldAlias with the part's FieldName.
                     If currentPart.FormFieldId <= 0 Then
-                        If listPickersForAskAboutCopy.Exists(Function(ctrl As XamlControl) ctrl.BuiltInField = Enums.Designer.BuiltInField.OrganizationalUnit) Then
+                        Dim askBuiltInField As Enums.Designer.BuiltInField = Enums.Designer.BuiltInField.OrganizationalUnit
+                        If currentPart.FieldName = IDENTITY_FIELD_NAME Then askBuiltInField = Enums.Designer.BuiltInField.Distribution
+                        If listPickersForAskAboutCopy.Exists(Function(ctrl As XamlControl) ctrl.BuiltInField = askBuiltInField) Then
                             partsForCopyToParentFile.RemoveAt(i)
                         End If
                     Else
