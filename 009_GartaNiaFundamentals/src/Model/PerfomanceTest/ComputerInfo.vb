@@ -501,7 +501,7 @@ Public Class ComputerInfo
         End If
 
         ' Blank or whitespace names never match.
-        If String.IsNullOrEmpty(diskName.Trim) Then
+        If String.IsNullOrWhiteSpace(diskName) Then
             Return Nothing
         End If
 
