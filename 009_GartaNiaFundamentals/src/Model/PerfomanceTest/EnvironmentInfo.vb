@@ -310,7 +310,7 @@ Namespace Model.PerfomanceTest
             Try
                 Dim objXmlSerializator As New Xml.Serialization.XmlSerializer(GetType(EnvironmentInfo))
 
-                fs = New IO.FileStream(xmlFilePath, IO.FileMode.Open)
+                fs = New IO.FileStream(xmlFilePath, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read)
 
                 Return CType(objXmlSerializator.Deserialize(fs), EnvironmentInfo)
 
@@ -382,6 +382,9 @@ Namespace Model.PerfomanceTest
                 ' A TIPC_SyncThread source skips the SQL Server and web server refresh. Every
                 ' other source runs it before the computer is merged, even when computerInfo is
                 ' Nothing.
+                If environmentInfo Is Nothing AndAlso computerInfo IsNot Nothing Then
+                    environmentInfo = New EnvironmentInfo()
+                End If
                 RefreshCommonEnvironmentInfo(provider, environmentInfo, gartaNiaWebServerURL)
             End If
 
@@ -928,11 +931,11 @@ Namespace Model.PerfomanceTest
 
             ' Removes every entry with exactly this name. The comparison is case-sensitive, and
             ' the name is trimmed first.
-            CurrentDomainComputersInfo.RemoveAll(Function(ci As ComputerInfo)
+            Return CurrentDomainComputersInfo.RemoveAll(Function(ci As ComputerInfo)
                                                      Return ci IsNot Nothing AndAlso
                                                          Not String.IsNullOrEmpty(ci.ComputerName) AndAlso
                                                          ci.ComputerName = computerName
-                                                 End Function)
+                                                 End Function) > 0
 
         End Function
 
