@@ -566,11 +566,11 @@ Namespace Model.PerfomanceTest
             ' without asking the provider, so callers must handle Nothing.
             Static repeatLock As Boolean = False
 
-            Try
-                If repeatLock Then
-                    Return Nothing
-                End If
+            If repeatLock Then
+                Return Nothing
+            End If
 
+            Try
                 ' Set before CheckProvider, so the Finally also clears it when CheckProvider
                 ' throws on a null provider.
                 repeatLock = True
