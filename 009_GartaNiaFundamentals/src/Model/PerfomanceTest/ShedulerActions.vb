@@ -45,7 +45,7 @@ Namespace Model.PerfomanceTest
                 Dim _nowDate = DateTime.Now
                 Dim delta = _nowDate.Subtract(Me.LastPerformAction.Value)
                 Dim deltaSeconds As Integer = CInt(delta.TotalSeconds)
-                Dim countOfInterval As Integer = CInt(deltaSeconds / Me.IntervalBetweenActions)
+                Dim countOfInterval As Integer = deltaSeconds \ Me.IntervalBetweenActions
                 Return countOfInterval > 0
             End If
         End Function
