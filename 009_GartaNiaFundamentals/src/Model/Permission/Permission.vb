@@ -73,6 +73,9 @@ Namespace Model.Permission
       End Get
       Set(value As Role)
         _Role = value
+        If (value IsNot Nothing) Then
+          _RoleId = value.RoleId
+        End If
       End Set
     End Property
 
