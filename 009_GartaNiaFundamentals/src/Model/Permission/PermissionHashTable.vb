@@ -93,9 +93,8 @@ Namespace Model.Permission
       Dim _return As New PermissionHashTable
       ' Nothing yields an empty table.
       If Not currentElement Is Nothing Then
-        ' The // path matches items anywhere in the owner document, not only those below
-        ' currentElement.
-        For Each item As XmlNode In currentElement.SelectNodes("//PermissionHashTableItem")
+        ' The .// path matches only items below currentElement.
+        For Each item As XmlNode In currentElement.SelectNodes(".//PermissionHashTableItem")
           _return.Add(CType(CInt(item.SelectSingleNode("Key").InnerText), Enums.Function), CBool(item.SelectSingleNode("Value").InnerText))
         Next
       End If
