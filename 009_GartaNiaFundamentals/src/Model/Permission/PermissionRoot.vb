@@ -51,17 +51,17 @@ Namespace Model.Permission
 #Region "IComparable Members"
 
     ''' <summary>
-    ''' Only tells equal from unequal: any difference returns -1 and never 1. Anything that is not a
+    ''' Orders by ObjectTableId, then by ObjectId; equal roots return 0. Anything that is not a
     ''' PermissionRoot, including Nothing, throws.
     ''' </summary>
     Public Function CompareTo(obj As Object) As Integer _
     Implements IComparable.CompareTo
       If (TypeOf obj Is PermissionRoot) Then
         Dim root As PermissionRoot = DirectCast(obj, PermissionRoot)
-        If ((Me.ObjectId = root.ObjectId) AndAlso (Me.ObjectTableId = root.ObjectTableId)) Then
-          Return 0
+        If (Me.ObjectTableId <> root.ObjectTableId) Then
+          Return CInt(Me.ObjectTableId).CompareTo(CInt(root.ObjectTableId))
         Else
-          Return -1
+          Return Me.ObjectId.CompareTo(root.ObjectId)
         End If
       Else
         Throw New InvalidCastException("Unable to cast obj to PermissionRoot")
