@@ -113,7 +113,7 @@ Namespace Model.Preferences
 			Return preferences
 		End Function
 		Public Shared Function LoadSettingsFromFile(provider As Provider, Optional instanceFolderName As String = "") As HiddenClientPreferences
-			Return LoadFromFile(Nothing, OfflineStorage.HiddenClientPreferencesPath(instanceFolderName))
+			Return LoadFromFile(provider, OfflineStorage.HiddenClientPreferencesPath(instanceFolderName))
 		End Function
 	End Class
 End Namespace
