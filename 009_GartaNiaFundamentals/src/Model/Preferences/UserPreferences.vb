@@ -115,7 +115,13 @@ Namespace Model.Preferences
                     End If
                 Next
 
-                Return Save(Me.Provider, CType(prefs, UserPreferences))
+                Dim newId As Integer = Save(Me.Provider, CType(prefs, UserPreferences))
+
+                If newId > 0 And Me.Id <> newId Then
+                    Me.Id = newId
+                End If
+
+                Return newId
             Else
                 Return Me.Save()
             End If
