@@ -19,8 +19,13 @@ Public Class ADOU
 	Dim cn As New SqlConnection(DatabaseProvider.ConnectionString)
 	Dim cm As New SqlCommand("ADOU_SelectAll", cn)
 	cm.CommandType = CommandType.StoredProcedure
-	cn.Open()
-	Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+	Try
+	  cn.Open()
+	  Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+	Catch
+	  cn.Dispose()
+	  Throw
+	End Try
   End Function
 
   Private Sub FillProperties(ObjectData As Model.AD.ADOU, dr As SelectAllADOU)
