@@ -148,7 +148,12 @@ Namespace Model.Providers.Database.API
             comm.CommandType = CommandType.StoredProcedure
             conn.Open()
 
-            Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Dispose()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -305,7 +310,12 @@ Namespace Model.Providers.Database.API
             comm.CommandType = CommandType.StoredProcedure
             conn.Open()
 
-            Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Dispose()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
