@@ -136,7 +136,12 @@ Namespace Model.Providers.Database.API
             comm.CommandType = CommandType.StoredProcedure
             conn.Open()
 
-            Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -259,7 +264,12 @@ Namespace Model.Providers.Database.API
             comm.CommandType = CommandType.StoredProcedure
             conn.Open()
 
-            Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
