@@ -77,8 +77,8 @@ Public Class Activity
     End Sub
 
     ''' <summary>
-    ''' The caller must close the returned reader, because that is the only thing that closes the
-    ''' connection opened here.
+    ''' The caller must close the returned reader, because once it is returned that is the only
+    ''' thing that closes the connection opened here.
     ''' </summary>
     Private Function LoadActivitiesByFileId_DR(ByVal fileId As Integer, ByVal selectDocuments As Boolean, ByVal selectNotes As Boolean, ByVal selectConversations As Boolean, ByVal selectDocumentShortcut As Boolean, ByVal selectDocumentIngoings As Boolean, ByVal selectDocumentOutgoings As Boolean, ByVal selectDocumentInternals As Boolean, ByVal selectDocumentWorkingDocument As Boolean, ByVal selectDocumentNone As Boolean, maxRecordsToGet As Integer) As SqlDataReader
         Dim conn As New SqlConnection(Me.DatabaseProvider.ConnectionString)
@@ -100,7 +100,12 @@ Public Class Activity
         ' The command text is a procedure name, so it fails unless CommandType is StoredProcedure.
         cmd.CommandType = CommandType.StoredProcedure
         conn.Open()
-        Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            conn.Dispose()
+            Throw
+        End Try
     End Function
 
     ''' <summary>
