@@ -105,7 +105,7 @@ Namespace Model.Providers.Database
                         Save(address, logEntryId, logEntryDataId)
                     Next
                 End If
-            Else
+            ElseIf list IsNot Nothing Then
                 Dim addressesToDelete As Dictionary(Of Integer, GartaNia.Fundamentals.Model.Users.Address) = New Dictionary(Of Integer, GartaNia.Fundamentals.Model.Users.Address)
                 For Each address As GartaNia.Fundamentals.Model.Users.Address In addressesInDatabase
                     ' Dictionary.Add throws if the database returns the same AddressId twice. Each
@@ -280,9 +280,12 @@ Namespace Model.Providers.Database
             cm.Parameters.Add("@AddressTypeId", SqlDbType.Int).Value = addressTypeId
             cm.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
             cm.CommandType = CommandType.StoredProcedure
-            cn.Open()
-            cm.ExecuteNonQuery()
-            cn.Close()
+            Try
+                cn.Open()
+                cm.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
             ' A nonzero return value converts to True and zero to False. The value can be read
             ' after Close because ReturnValue is filled by ExecuteNonQuery.
             Dim retValue As Boolean = CType(cm.Parameters("@ReturnId").Value, Boolean)
@@ -352,7 +355,12 @@ Namespace Model.Providers.Database
             cn.Open()
             ' CloseConnection hands the connection to the reader. The connection stays open until
             ' the caller closes the reader, so every caller must close it in a Finally.
-            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Dispose()
+                Throw
+            End Try
         End Function
         Public Function LoadPrimaryByContactId_DR(ByVal tableId As Integer, ByVal recordId As Integer) As SqlDataReader
             Dim cn As SqlConnection = New SqlConnection(DatabaseProvider.ConnectionString) 'creo la connessione al DB
@@ -362,7 +370,12 @@ Namespace Model.Providers.Database
             cm.CommandType = CommandType.StoredProcedure
             cn.Open()
             ' Same ownership rule as above: closing the reader closes the connection.
-            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Dispose()
+                Throw
+            End Try
         End Function
         ''' <summary>
         ''' The format of userIdList is defined by Address_LoadByUserIdList; here it is passed
