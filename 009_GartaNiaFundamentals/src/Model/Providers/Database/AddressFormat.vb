@@ -193,7 +193,12 @@ Namespace Model.Providers.Database
             Dim sqlCmd As New Microsoft.Data.SqlClient.SqlCommand("AddressFormat_LoadAll", sqlCon)
             sqlCmd.CommandType = CommandType.StoredProcedure
             sqlCon.Open()
-            Return sqlCmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return sqlCmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                sqlCon.Close()
+                Throw
+            End Try
         End Function
         Private Function AddressFormatLoadById_DR(AddressFormatId As Integer) As Microsoft.Data.SqlClient.SqlDataReader
             Dim sqlCon As New Microsoft.Data.SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
@@ -201,7 +206,12 @@ Namespace Model.Providers.Database
             sqlCmd.Parameters.Add("@AddressFormatId", SqlDbType.Int).Value = AddressFormatId
             sqlCmd.CommandType = CommandType.StoredProcedure
             sqlCon.Open()
-            Return sqlCmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return sqlCmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                sqlCon.Close()
+                Throw
+            End Try
         End Function
 
 
