@@ -133,7 +133,12 @@ Namespace Model.Providers.Database
             sqlCmd.Parameters.Add("@AddressFormatCountryId", SqlDbType.Int).Value = addressFormatCountryId
             sqlCmd.CommandType = CommandType.StoredProcedure
             sqlCon.Open()
-            Return sqlCmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return sqlCmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                sqlCon.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -256,7 +261,12 @@ Namespace Model.Providers.Database
             sqlCmd.Parameters.Add("@AddressFormatId", SqlDbType.Int).Value = addressFormatId
             sqlCmd.CommandType = CommandType.StoredProcedure
             sqlCon.Open()
-            Return sqlCmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return sqlCmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                sqlCon.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
