@@ -162,8 +162,8 @@ Public Class AddressType
 
     ''' <summary>
     ''' The connection is not in a Using block. CommandBehavior.CloseConnection makes the returned
-    ''' reader the connection's only owner, so the connection closes only when that reader is
-    ''' closed.
+    ''' reader the connection's only owner, so once the reader is returned the connection closes
+    ''' only when that reader is closed.
     ''' </summary>
     Private Function AddressTypeLoadAll_DR() As SqlDataReader
 
@@ -173,7 +173,12 @@ Public Class AddressType
         dataCommand.CommandType = CommandType.StoredProcedure
 
         gartaNiaConnection.Open()
-        Return dataCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return dataCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            gartaNiaConnection.Dispose()
+            Throw
+        End Try
 
     End Function
 
@@ -589,7 +594,12 @@ Public Class AddressType
         dataCommand.CommandType = CommandType.StoredProcedure
 
         gartaNiaConnection.Open()
-        Return dataCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return dataCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            gartaNiaConnection.Dispose()
+            Throw
+        End Try
     End Function
 
     Public Overrides Function LoadByTableId(tableId As TableId) As GartaNiaObjectList(Of Model.AddressBook.AddressType)
@@ -712,7 +722,12 @@ Public Class AddressType
         dataCommand.CommandType = CommandType.StoredProcedure
 
         gartaNiaConnection.Open()
-        Return dataCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return dataCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            gartaNiaConnection.Dispose()
+            Throw
+        End Try
     End Function
 
 End Class
