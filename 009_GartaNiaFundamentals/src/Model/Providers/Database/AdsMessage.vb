@@ -163,9 +163,12 @@ Namespace Model.Providers.Database
       comm.Parameters.Add("@MessageId", SqlDbType.Int).Value = adsMessageId
       comm.CommandType = CommandType.StoredProcedure
 
-      conn.Open()
-      comm.ExecuteNonQuery()
-      conn.Close()
+      Try
+        conn.Open()
+        comm.ExecuteNonQuery()
+      Finally
+        conn.Close()
+      End Try
     End Sub
 
 #End Region
@@ -285,7 +288,12 @@ Namespace Model.Providers.Database
       comm.CommandType = CommandType.StoredProcedure
 
       conn.Open()
-      Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        conn.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
