@@ -61,9 +61,12 @@ Namespace Model.Providers.Database.Agenda
             ' procedure always receives the user performing the delete.
             cm.Parameters.Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.CurrentUser.UserId
             cm.CommandType = CommandType.StoredProcedure
-            cn.Open()
-            cm.ExecuteNonQuery()
-            cn.Close()
+            Try
+                cn.Open()
+                cm.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
         End Sub
 
         Public Overrides Sub DeleteByMeetingId(meetingId As Integer)
@@ -113,7 +116,12 @@ Namespace Model.Providers.Database.Agenda
             cm.Parameters.Add("@OriginalDocumentVersionId", SqlDbType.Int).Value = originalDocumentVersionId
             cm.CommandType = CommandType.StoredProcedure
             cn.Open()
-            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -142,7 +150,12 @@ Namespace Model.Providers.Database.Agenda
             cm.Parameters.Add("@OriginalDocumentId", SqlDbType.Int).Value = originalDocumentId
             cm.CommandType = CommandType.StoredProcedure
             cn.Open()
-            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
 
 
