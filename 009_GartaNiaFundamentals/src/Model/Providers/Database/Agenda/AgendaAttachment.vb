@@ -74,10 +74,13 @@ Public Class AgendaAttachment
         ' together with the attachment id.
         cmd.Parameters.Add("@UserId", SqlDbType.Int).Value = Me.DatabaseProvider.CurrentUser.UserId
         cmd.CommandType = CommandType.StoredProcedure
-        conn.Open()
-        cmd.ExecuteNonQuery()
-        ' Close is reached only when ExecuteNonQuery succeeds.
-        conn.Close()
+        Try
+            conn.Open()
+            cmd.ExecuteNonQuery()
+        Finally
+            ' Close runs whether or not ExecuteNonQuery succeeds.
+            conn.Close()
+        End Try
     End Sub
 
     Public Overrides Sub DeleteEntirely(agendaAttachmentId As Integer)
@@ -268,7 +271,12 @@ Public Class AgendaAttachment
         conn.Open()
         ' CloseConnection ties the connection to the reader, so the caller's dr.Close() also
         ' closes the connection opened here. The reader must be closed on every path.
-        Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            conn.Close()
+            Throw
+        End Try
     End Function
 
 #End Region
@@ -470,7 +478,12 @@ Public Class AgendaAttachment
         cmd.Parameters.Add("@AgendaItemId", SqlDbType.Int).Value = agendaItemId
         cmd.CommandType = CommandType.StoredProcedure
         conn.Open()
-        Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            conn.Close()
+            Throw
+        End Try
     End Function
 
 #End Region
