@@ -94,7 +94,12 @@ Public Class AgendaFunction
         cmd.CommandType = CommandType.StoredProcedure
         conn.Open()
         ' CloseConnection lets dr.Close() in LoadAll also close this connection.
-        Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            conn.Close()
+            Throw
+        End Try
     End Function
 
 #End Region
@@ -169,7 +174,12 @@ Public Class AgendaFunction
         cmd.Parameters.Add("@Id", SqlDbType.Int).Value = functionId
         cmd.CommandType = CommandType.StoredProcedure
         conn.Open()
-        Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            conn.Close()
+            Throw
+        End Try
     End Function
 
 #End Region
@@ -220,9 +230,12 @@ Public Class AgendaFunction
         cmd.Parameters.Add("@Id", SqlDbType.Int).Value = functionId
         cmd.CommandType = CommandType.StoredProcedure
         conn.Open()
-        cmd.ExecuteNonQuery()
-        ' Close is reached only when ExecuteNonQuery succeeds.
-        conn.Close()
+        Try
+            cmd.ExecuteNonQuery()
+        Finally
+            ' Close is reached whether or not ExecuteNonQuery succeeds.
+            conn.Close()
+        End Try
     End Sub
 
 #End Region
