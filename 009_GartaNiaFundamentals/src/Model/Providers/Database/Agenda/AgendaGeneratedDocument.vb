@@ -45,6 +45,7 @@ Namespace Model.Providers.Database.Agenda
                 oCmd.CommandType = CommandType.StoredProcedure
                 oConn.Open()
                 oCmd.ExecuteNonQuery()
+                Return CInt(oCmd.Parameters("@ReturnId").Value)
             Finally
                 If oConn IsNot Nothing Then
                     oConn.Close()
