@@ -244,7 +244,12 @@ Namespace Model.Providers.Database.Agenda
 
       sqlConnection.Open()
 
-      Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        sqlConnection.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
@@ -328,8 +333,11 @@ Namespace Model.Providers.Database.Agenda
       sqlCommand.CommandType = CommandType.StoredProcedure
 
       sqlConnection.Open()
-      sqlCommand.ExecuteNonQuery()
-      sqlConnection.Close()
+      Try
+        sqlCommand.ExecuteNonQuery()
+      Finally
+        sqlConnection.Close()
+      End Try
     End Sub
 
     ''' <summary>
@@ -344,8 +352,11 @@ Namespace Model.Providers.Database.Agenda
       sqlCommand.CommandType = CommandType.StoredProcedure
 
       sqlConnection.Open()
-      sqlCommand.ExecuteNonQuery()
-      sqlConnection.Close()
+      Try
+        sqlCommand.ExecuteNonQuery()
+      Finally
+        sqlConnection.Close()
+      End Try
     End Sub
 
     Public Overrides Sub SaveSorting(agendaItemId As Integer, sorting As Integer)
