@@ -120,8 +120,13 @@ Namespace Model.Providers.Database.Agenda
             cmd.Parameters.Add("@AgendaItemType", Data.SqlDbType.Int).Value = CInt(agendaType)
             cmd.Parameters.Add("@UserId", Data.SqlDbType.Int).Value = DatabaseProvider.CurrentUser.UserId
             cmd.CommandType = CommandType.StoredProcedure
-            cn.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                cn.Open()
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Dispose()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
