@@ -128,9 +128,14 @@ Namespace Model.Providers.Database.Agenda
       command.CommandType = CommandType.StoredProcedure
 
       connection.Open()
-      ' CloseConnection keeps the connection open after this method returns and closes it only
-      ' when the reader is closed, so the caller owns closing it.
-      Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        ' CloseConnection keeps the connection open after this method returns and closes it only
+        ' when the reader is closed, so the caller owns closing it.
+        Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        connection.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
