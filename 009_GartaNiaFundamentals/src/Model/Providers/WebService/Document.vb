@@ -2583,17 +2583,16 @@ Namespace Model.Providers.WebService
                 ElseIf result.Length > 0 Then
 
                     ' A blank first part or the marker text "Empty GartaNiaObject" means no
-                    ' document, and the message part is not read in that case.
+                    ' document; the message part is still read below.
                     If String.IsNullOrEmpty(result(0).Trim) OrElse result(0) = "Empty GartaNiaObject" Then
                         document = Nothing
                         feedBackMessages = String.Empty
-                        Exit Sub
+                    Else
+                        ' The first part is wrapped in a Response, so the same ToXmlElement conversion
+                        ' is used as for a reply that holds only a document.
+                        Dim providerResponse As New Provider.Response(result(0))
+                        document = Model.Document.FromXml(provider, providerResponse.ToXmlElement)
                     End If
-
-                    ' The first part is wrapped in a Response, so the same ToXmlElement conversion
-                    ' is used as for a reply that holds only a document.
-                    Dim providerResponse As New Provider.Response(result(0))
-                    document = Model.Document.FromXml(provider, providerResponse.ToXmlElement)
 
                 End If
                 If result.Length > 1 Then
