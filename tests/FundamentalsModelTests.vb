@@ -112,4 +112,26 @@ Public Class FundamentalsModelTests
         Assert.Equal("1;3;2", list.GetIdsToString())
     End Sub
 
+    ' Text bound for XML or the database loses only what XML cannot hold: an emoji (a surrogate
+    ' pair) stays whole, and a bare file name gets no directory part.
+    <Fact>
+    Public Sub TextFunctionsKeepAnEmojiAndABareFileName()
+        Dim text = "Budget " & Char.ConvertFromUtf32(&H1F600) & " 2026"
+        Assert.Equal(text, Global.GartaNia.Fundamentals.Functions.String.RemoveIllegalXMLChars(text))
+        Assert.Equal("notes.txt", Global.GartaNia.Fundamentals.Functions.String.CutLongPath("notes.txt"))
+    End Sub
+
+    ' Agenda merge data travels as XML: an item and its attachments keep their extensions.
+    <Fact>
+    Public Sub AgendaMergeItemAndItsAttachmentKeepTheirExtensionThroughXml()
+        Dim item As New Model.Agenda.AgendaItemForMerge With {.Title = "Budget", .Extension = ".docx"}
+        item.Attachments.Add(New Model.Agenda.AgendaAttachmentForMerge With {.Title = "Annex", .Extension = ".pdf"})
+        Dim doc As New System.Xml.XmlDocument()
+        Dim root = doc.CreateElement("items")
+        doc.AppendChild(root)
+        Dim read = Model.Agenda.AgendaItemForMerge.FromXml(item.ToXml(root))
+        Assert.Equal(".docx", read.Extension)
+        Assert.Equal(".pdf", read.Attachments(0).Extension)
+    End Sub
+
 End Class
