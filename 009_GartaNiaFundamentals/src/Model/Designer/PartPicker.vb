@@ -167,9 +167,10 @@ Namespace Model.Designer
 
                 Next
 
-                ' TrimEnd treats the delimiter as a set of characters, so every trailing '~' is
-                ' removed. For example, ids 5 and 7 named A and B give "5|||A~~~7|||B".
-                Return returnString.TrimEnd(ListDelimiter.ToCharArray)
+                ' Only the final delimiter is removed, so a trailing '~' of the last name is kept.
+                ' For example, ids 5 and 7 named A and B give "5|||A~~~7|||B".
+                If returnString.EndsWith(ListDelimiter) Then returnString = returnString.Substring(0, returnString.Length - ListDelimiter.Length)
+                Return returnString
 
             End Function
 
