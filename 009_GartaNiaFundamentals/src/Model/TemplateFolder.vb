@@ -108,15 +108,17 @@ Public Class TemplateFolder
             End If
 
             Dim result As Boolean = False
-            If diffProvider Is Nothing = False Then
-                result = diffProvider.TemplateFolder.InUse(templateFolderId)
-            Else
-                result = provider.TemplateFolder.InUse(templateFolderId)
-            End If
-
-            If diffProvider Is Nothing = False Then
-                diffProvider.Dispose()
-            End If
+            Try
+                If diffProvider Is Nothing = False Then
+                    result = diffProvider.TemplateFolder.InUse(templateFolderId)
+                Else
+                    result = provider.TemplateFolder.InUse(templateFolderId)
+                End If
+            Finally
+                If diffProvider Is Nothing = False AndAlso diffProvider IsNot provider Then
+                    diffProvider.Dispose()
+                End If
+            End Try
             diffProvider = Nothing
             Return result
         End Function
