@@ -92,8 +92,12 @@ Namespace Model.Signing
       End If
 
       Dim ret As SigningMessage
-      If (newProvider IsNot Nothing) Then ret = newProvider.SigningMessage.LoadById(id)
-      If (newProvider IsNot Nothing) Then newProvider.Dispose() : newProvider = Nothing
+      Try
+        If (newProvider IsNot Nothing) Then ret = newProvider.SigningMessage.LoadById(id)
+      Finally
+        If (newProvider IsNot Nothing) AndAlso (newProvider IsNot provider) Then newProvider.Dispose()
+        newProvider = Nothing
+      End Try
 
       Return ret
     End Function
