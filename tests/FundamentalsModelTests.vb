@@ -134,4 +134,39 @@ Public Class FundamentalsModelTests
         Assert.Equal(".pdf", read.Attachments(0).Extension)
     End Sub
 
+    ' Weeks run Monday to Sunday: on Sunday 9 June 2024 this week is 3 to 9 June and last week
+    ' 27 May to 2 June.
+    <Fact>
+    Public Sub WeekAnchorsOnASundayKeepItInItsWeek()
+        Dim sunday As New Date(2024, 6, 9)
+        Assert.Equal(New Date(2024, 6, 3), Model.CustomTimePeriod.CalculateDateForAutomaticDiscarding(sunday, Model.CustomTimePeriod.TimePeriodConstant.ThisWeekFirstDay))
+        Assert.Equal(sunday, Model.CustomTimePeriod.CalculateDateForAutomaticDiscarding(sunday, Model.CustomTimePeriod.TimePeriodConstant.ThisWeekLastDay))
+        Assert.Equal(New Date(2024, 5, 27), Model.CustomTimePeriod.CalculateDateForAutomaticDiscarding(sunday, Model.CustomTimePeriod.TimePeriodConstant.LastWeekFirstDay))
+        Assert.Equal(New Date(2024, 6, 2), Model.CustomTimePeriod.CalculateDateForAutomaticDiscarding(sunday, Model.CustomTimePeriod.TimePeriodConstant.LastWeekLastDay))
+    End Sub
+
+    ' A version's document data file holds the gzipped text and nothing after it.
+    <Fact>
+    Public Sub DocumentDataFileHoldsExactlyTheText()
+        Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString())
+        Try
+            Dim data As New Model.DocumentVersionForDocumentDataMove(Nothing, 1, IO.Path.Combine(folder, "1.dat"), "<data>abc</data>", Nothing, Nothing)
+            Assert.True(Model.DocumentVersion.CreateDocumentDataFile(data))
+            Dim bytes = Model.Providers.WebService.CompressWrapper.DeCompressBytes(IO.File.ReadAllBytes(data.DocumentDataPath), 2)
+            Assert.Equal("<data>abc</data>", Text.Encoding.UTF8.GetString(bytes))
+        Finally
+            If IO.Directory.Exists(folder) Then IO.Directory.Delete(folder, True)
+        End Try
+    End Sub
+
+    ' A merge grid whose result has no column headed "key" keeps every data column.
+    <Fact>
+    Public Sub QueryResultWithoutAKeyColumnKeepsAllColumns()
+        Dim result = Model.DatabaseConnection.QueryResultItem.Create(Nothing)
+        result.Values.Add(New List(Of String) From {"Name", "City"})
+        result.Values.Add(New List(Of String) From {"A", "Oslo"})
+        Dim grid = result.GetQueryResultItemWithoutKeyColumnAndHeaders()
+        Assert.Equal({"A", "Oslo"}, grid.Values.Single())
+    End Sub
+
 End Class
