@@ -675,7 +675,7 @@ Namespace Model
                 .OUId = GetInteger(currentElement, "ouId")
                 .Name = GetString(currentElement, "name")
                 .Description = GetString(currentElement, "description")
-                .Sort = GetInteger(currentElement, "sort")
+                .Sort = GetDouble(currentElement, "sort")
                 .Guid = GetString(currentElement, "guid")
                 .Created = GetDate(currentElement, "created")
                 .CreatedBy = GetInteger(currentElement, "createdBy")
