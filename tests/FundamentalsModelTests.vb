@@ -169,4 +169,23 @@ Public Class FundamentalsModelTests
         Assert.Equal({"A", "Oslo"}, grid.Values.Single())
     End Sub
 
+    ' A report row read back from its XML keeps its file types, so it is reported as a file with
+    ' its extensions and not as a folder.
+    <Fact>
+    Public Sub FileReportRowKeepsItsFileTypesFromXml()
+        Dim doc As New Xml.XmlDocument()
+        doc.LoadXml("<FileReportObject objectName=""Lease"" objectType=""Document"" fileType=""docx,pdf"" path=""Legal"" objectLastEdited=""2026-01-05 08:00:00Z"" objectLastEditedBy=""demo"" objectDescription="""" />")
+        Dim row = Model.DocumentsAndFiles.FileReportObject.FromXml(Nothing, doc.DocumentElement)
+        Assert.Equal("docx,pdf", row.FileType)
+    End Sub
+
+    ' A document name pattern with two date tokens gets both dates, and MID from position 0
+    ' starts at the first character.
+    <Fact>
+    Public Sub DocumentNamePatternResolvesEachDateAndMidFromZero()
+        Dim name = Model.HierachyItems.Organization.OUItemNameFormatter.GetDefaultDocumentName("(DATE,yyyy) TEMPLATE_TITLE (DATE,mm)", "", "", "", "", "Memo")
+        Assert.Equal(Date.Now.Year & " Memo " & Date.Now.Month.ToString("00"), name)
+        Assert.Equal("Mem", Model.HierachyItems.Organization.OUItemNameFormatter.GetDefaultDocumentName("MID(TEMPLATE_TITLE,0,3)", "", "", "", "", "Memo"))
+    End Sub
+
 End Class
