@@ -844,7 +844,7 @@ Namespace Model.Log
                     result = prov.LogEntry.Save(Me)
                 End If
             Finally
-                If (prov IsNot Nothing) Then
+                If (prov IsNot Nothing) AndAlso (prov IsNot Me.Provider) Then
                     prov.Dispose()
                 End If
 
