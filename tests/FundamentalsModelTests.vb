@@ -98,6 +98,51 @@ Public Class FundamentalsModelTests
         Assert.Equal(Global.GartaNia.Fundamentals.Label.GetLabel("@General_Earlier"), EnumValueToLabel.EnumValueToString(period))
     End Sub
 
+    ' License manager upgrade slots keep their times as HHMM, but count hours in minutes: a weekday
+    ' slot from 0830, a slot from 1030 to 1200 and a whole weekend slot.
+    <Fact>
+    Public Sub UpgradeSlotHoursAreCountedInMinutes()
+        Dim slot = Model.LicenseManager.UpgradeTimeSlot.Create(Model.Providers.WebService.Provider.Create(Model.Session.WebServiceSession.Create()))
+        slot.UpgradeDate = New Date(2026, 12, 14)
+        slot.UpgradeTimeFrom = 830
+        slot.UpgradeTimeTo = 1000
+        Assert.Equal(0.5, slot.GetOutsideWorkingHours, 6)
+        slot.UpgradeTimeFrom = 1030
+        slot.UpgradeTimeTo = 1200
+        Assert.Equal(1.5, slot.TimeSlotDuration, 6)
+        slot.UpgradeDate = New Date(2026, 12, 19)
+        slot.UpgradeTimeFrom = 1000
+        slot.UpgradeTimeTo = 1400
+        Assert.Equal(4.0, slot.GetOutsideWorkingHours, 6)
+    End Sub
+
+    ' A mail list's XML, as the web service sends it, carries the identity value there and back.
+    <Fact>
+    Public Sub MailListIdentityValueSurvivesItsXml()
+        Dim provider = Model.Providers.WebService.Provider.Create(Model.Session.WebServiceSession.Create())
+        Dim mailList = Model.MailList.DocumentMailList.Create(provider)
+        mailList.IdentityValue = "0101701234"
+        Dim written As New Xml.XmlDocument()
+        written.LoadXml("<list />")
+        Assert.Equal("0101701234", Model.MailList.DocumentMailList.FromXml(provider, mailList.ToXml(written.DocumentElement)).IdentityValue)
+    End Sub
+
+    ' A user's picture is cropped to a circle once: the crop is recorded on the copy, not on its
+    ' source, and a resize of the cropped copy still counts as cropped.
+    <Fact>
+    Public Sub CircleCropIsRecordedOnTheCopyAndKeptByAResize()
+        Using source As New Drawing.Bitmap(16, 16)
+            Model.ImageTransformHistory.BitmapCopyTagAndAddNewAction(Nothing, Nothing, source, Model.TransformAction.ActionType.LoadThumbByRecordId)
+            Using cropped = Model.Imaging.ImageCropToCircleByAntiAlias(Nothing, source, TableId.E_User_23)
+                Assert.True(Model.ImageTransformHistory.IsAlreadyCroppedToCircle(Nothing, cropped))
+                Assert.False(Model.ImageTransformHistory.IsAlreadyCroppedToCircle(Nothing, source))
+                Using resized = Model.Imaging.FitImage(Nothing, cropped, New Drawing.Size(32, 32), Model.Imaging.ImageFitOptions.GrowAndShrink, Drawing.Color.White)
+                    Assert.True(Model.ImageTransformHistory.IsAlreadyCroppedToCircle(Nothing, resized))
+                End Using
+            End Using
+        End Using
+    End Sub
+
     Public Class Item
         Public Property Id As Integer
         Public Property Name As String
