@@ -233,4 +233,27 @@ Public Class FundamentalsModelTests
         Assert.Equal("Mem", Model.HierachyItems.Organization.OUItemNameFormatter.GetDefaultDocumentName("MID(TEMPLATE_TITLE,0,3)", "", "", "", "", "Memo"))
     End Sub
 
+    ' An agenda template's repeat block may be left empty, and its field names may hold
+    ' parentheses; both are filled in like any other (009 AgendaExternalHtmlMerge, EmailMerge).
+    <Fact>
+    Public Sub AgendaTemplateFillsEmptyRepeatBlockAndNamesWithParentheses()
+        Dim amount As New Model.Agenda.AgendaMergeProperty With {.PropertyName = "Amount (EUR)", .PropertyValue = "100", .PropertyValueType = AgendaMergeValueType.HtmlString}
+        Dim merge As New Model.Merge.AgendaExternalHtmlMerge("<p>[Amount (EUR)]</p><ul>[meeting_repeat_start][meeting_repeat_end]</ul>", New Model.GartaNiaObjectList(Of Model.Agenda.AgendaMergeProperty)({amount}))
+        merge.PerformMerge()
+        Assert.Equal("<p>100</p><ul></ul>", merge.MergeResult)
+    End Sub
+
+    ' Mail text ending with the close of an Outlook conditional comment keeps it.
+    <Fact>
+    Public Sub LeftoverTagsGoButAClosingConditionalCommentAtTheEndStays()
+        Assert.Equal("Hi <!--[if mso]>x<![endif]-->", Model.Merge.EmailMerge.RemoveTags("Hi [name]<!--[if mso]>x<![endif]-->"))
+    End Sub
+
+    ' An empty line between two lines of a formatted value stays a line of its own.
+    <Fact>
+    Public Sub FormattedTextKeepsEmptyLines()
+        Dim pieces = Model.Merge.FormattedText.GetFormattedStringsList("<b>a" & vbCrLf & vbCrLf & "b</b>")
+        Assert.Equal({"a", vbCrLf, vbCrLf, "b"}, pieces.Select(Function(p) p.Text))
+    End Sub
+
 End Class
