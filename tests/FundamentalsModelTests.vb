@@ -256,4 +256,30 @@ Public Class FundamentalsModelTests
         Assert.Equal({"a", vbCrLf, vbCrLf, "b"}, pieces.Select(Function(p) p.Text))
     End Sub
 
+    <Fact>
+    Public Sub FieldKeepsItsFlagsInsideANamedElement()
+        Dim provider = Model.Providers.WebService.Provider.Create(Model.Session.WebServiceSession.Create())
+        Dim field As New Model.MetaForms.Field(provider, Enums.Designer.BaseFieldType.Text) With {.Name = "Amount", .Description = "Net amount", .UseInSearch = True}
+        Dim document As New System.Xml.XmlDocument()
+        document.AppendChild(document.CreateElement("item"))
+        field.ToXml(document.DocumentElement, "metaField")
+        Dim read = Model.MetaForms.Field.FromXml(provider, document.DocumentElement, "metaField")
+        Assert.Equal("Net amount", read.Description)
+        Assert.True(read.UseInSearch)
+    End Sub
+
+    <Fact>
+    Public Sub InvoiceApprovalNotificationReadsAsATaskWithItsCreatorName()
+        Dim provider = Model.Providers.WebService.Provider.Create(Model.Session.WebServiceSession.Create())
+        Dim sent = DirectCast(Model.Notification.Notification.Create(provider, Model.Notification.Notification.NotificationType.InvoiceApprovalNotification), Model.Notification.TaskNotification)
+        sent.TaskTypeName = "Approve invoice"
+        Dim document As New System.Xml.XmlDocument()
+        document.AppendChild(document.CreateElement("notifications"))
+        Dim element = sent.ToXml(document.DocumentElement)
+        element.SetAttribute("createdBy_DisplayName", "Demo User")
+        Dim read = Model.Notification.Notification.FromXml(provider, element)
+        Assert.Equal("Approve invoice", Assert.IsType(Of Model.Notification.TaskNotification)(read).TaskTypeName)
+        Assert.Equal("Demo User", read.CreatedBy_DisplayName)
+    End Sub
+
 End Class
