@@ -720,7 +720,7 @@ Namespace Model
         Public Shared Function GetNumericValueAsString(numericString As String, pattern As String, cultureName As String) As String
             ' Without a pattern nothing is parsed, so non-numeric text passes through unchanged.
             If Not String.IsNullOrEmpty(pattern) Then
-                Dim cultureInfo As New Globalization.CultureInfo(cultureName)
+                Dim cultureInfo As Globalization.CultureInfo = If(String.IsNullOrEmpty(cultureName), Globalization.CultureInfo.CurrentCulture, New Globalization.CultureInfo(cultureName))
                 ' Both '.' and ',' are replaced by the current culture's decimal separator before
                 ' parsing. Under a culture that uses '.', "12,5" becomes "12.5"; with pattern
                 ' "0.00" and cultureName "en-US" the result is "12.50". A value with group
