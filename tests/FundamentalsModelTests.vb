@@ -282,4 +282,16 @@ Public Class FundamentalsModelTests
         Assert.Equal("Demo User", read.CreatedBy_DisplayName)
     End Sub
 
+    <Fact>
+    Public Sub FileNodeStandsForItsRecordAndKeepsItsParentFile()
+        Dim provider = Model.Providers.WebService.Provider.Create(Model.Session.WebServiceSession.Create())
+        Dim record = Model.File.Create(provider)
+        record.Id = 100
+        record.ParentFileId = 10
+        record.HasNotes = False
+        Dim node = Model.Nodes.File.Create(record)
+        Assert.Equal(100, node.Id)
+        Assert.Equal(10, node.ConvertToFile().ParentFileId)
+    End Sub
+
 End Class
