@@ -108,7 +108,7 @@ Namespace Model.Providers.Database
                         If retVal > 0 And phone.PhoneId = 0 Then phone.PhoneId = retVal
                     Next
                 End If
-            Else
+            ElseIf list IsNot Nothing Then
                 ' Keyed by PhoneId. Add throws ArgumentException if the load returns the same
                 ' PhoneId twice.
                 Dim originalValues As New Generic.Dictionary(Of Integer, GartaNia.Fundamentals.Model.Users.Phone)
@@ -121,8 +121,7 @@ Namespace Model.Providers.Database
                 ' last one is made primary before it is saved. Example: three phones, none
                 ' primary, so the third is saved as primary. Extra primaries are left as they are.
                 Dim hasPrimary As Boolean = False
-                ' list must not be Nothing here, because list.Count is read without a check. An
-                ' empty list runs no iterations, so no phone is saved and every stored phone is
+                ' An empty list runs no iterations, so no phone is saved and every stored phone is
                 ' deleted below.
                 For listCount = 0 To list.Count - 1
                     Dim phone = list(listCount)
