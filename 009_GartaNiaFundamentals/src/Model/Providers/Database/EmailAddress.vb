@@ -257,7 +257,7 @@ Namespace Model.Providers.Database
                         End If
                     Next
                 End If
-            Else
+            ElseIf list IsNot Nothing Then
 
                 Dim oldList As New System.Collections.Generic.Dictionary(Of Integer, Model.Users.EmailAddress)
                 For Each child In savedList
