@@ -143,6 +143,32 @@ Public Class FundamentalsModelTests
         End Using
     End Sub
 
+    ' A permission table is read from its own element only, though its document holds other
+    ' tables too; and permission roots sort by table, then by id.
+    <Fact>
+    Public Sub PermissionTableReadsItsOwnItems()
+        Dim doc As New Xml.XmlDocument()
+        Dim parent = doc.AppendChild(doc.CreateElement("tables"))
+        Dim first As New Model.Permission.PermissionHashTable()
+        first.Add(Enums.Function.SetupTemplates, True)
+        Dim second As New Model.Permission.PermissionHashTable()
+        second.Add(Enums.Function.SetupTemplates, False)
+        second.Add(Enums.Function.ModuleLogViewer, True)
+        first.ToXml(CType(parent, Xml.XmlElement))
+        Dim read = Model.Permission.PermissionHashTable.FromXml(second.ToXml(CType(parent, Xml.XmlElement)))
+        Assert.Equal(2, read.Count)
+        Assert.False(read(Enums.Function.SetupTemplates))
+    End Sub
+
+    <Fact>
+    Public Sub PermissionRootsSortByTableThenId()
+        Dim roots As New List(Of Model.Permission.PermissionRoot) From {
+            New Model.Permission.PermissionRoot(7, TableId.Document), New Model.Permission.PermissionRoot(5, TableId.File),
+            New Model.Permission.PermissionRoot(3, TableId.Document), New Model.Permission.PermissionRoot(3, TableId.File)}
+        roots.Sort()
+        Assert.Equal({"5:3", "5:5", "10:3", "10:7"}, roots.Select(Function(r) CInt(r.ObjectTableId) & ":" & r.ObjectId))
+    End Sub
+
     Public Class Item
         Public Property Id As Integer
         Public Property Name As String
