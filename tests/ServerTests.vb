@@ -61,6 +61,20 @@ Public Class ServerTests
     End Sub
 
     ''' <summary>
+    ''' A new search preference saved without its field values keeps the id the store gave it, so
+    ''' its next save replaces that record instead of adding another.
+    ''' </summary>
+    <Fact>
+    Public Sub SearchPreferencesKeepTheirRecordOnTheNextSave()
+        Dim provider = Providers.WebService.Provider.Create(Session.WebServiceSession.Create())
+        Users.User.LoadByPassword(provider, "demo", "demo", "")
+        Dim search = Preferences.SearchUserPreferences.Create(provider)
+        Dim id = search.SaveWithoutValuesAndSettings()
+        Assert.True(id > 0)
+        Assert.Equal(id, search.SaveWithoutValuesAndSettings())
+    End Sub
+
+    ''' <summary>
     ''' The CVR register's address, account and password (703-705), stored nowhere yet: each loads
     ''' as its default of the class the register's reader casts it to, is saved and reads back.
     ''' </summary>
