@@ -123,7 +123,12 @@ Namespace Model.Providers.Database
       comm.CommandType = CommandType.StoredProcedure
 
       conn.Open()
-      Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        conn.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
@@ -387,7 +392,12 @@ Namespace Model.Providers.Database
       comm.CommandType = CommandType.StoredProcedure
 
       conn.Open()
-      Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        conn.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
