@@ -117,7 +117,12 @@ Namespace Model.Providers.Database.Agenda
             oConn.Open()
             ' CloseConnection ties the connection to the reader, so the caller must close the
             ' reader to release the connection, as LoadById does in its Finally block.
-            Return oCmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return oCmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                oConn.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -230,7 +235,12 @@ Namespace Model.Providers.Database.Agenda
             oConn.Open()
             ' As with LoadById, closing the returned reader also closes the connection;
             ' LoadByMeetingId does this in its Finally block.
-            Return oCmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return oCmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                oConn.Close()
+                Throw
+            End Try
         End Function
 
         Public Overrides Sub CreateAgendaDocument(meetingId As Integer, agendaType As AgendaItemType, lockedStatus As AgendaLockedType, isProforma As Boolean)
