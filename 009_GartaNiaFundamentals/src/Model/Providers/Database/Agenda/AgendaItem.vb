@@ -318,7 +318,12 @@ Namespace Model.Providers.Database.Agenda
 
       sqlConnection.Open()
 
-      Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        sqlConnection.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
@@ -473,7 +478,12 @@ Namespace Model.Providers.Database.Agenda
 
       sqlConnection.Open()
 
-      Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        sqlConnection.Close()
+        Throw
+      End Try
     End Function
 
     Public Overrides Function ImportFixedItem(meetingId As Integer, item As Model.Agenda.FixedAgendaItemForImport) As Integer
@@ -547,7 +557,12 @@ Namespace Model.Providers.Database.Agenda
 
       sqlConnection.Open()
 
-      Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        sqlConnection.Close()
+        Throw
+      End Try
     End Function
 
     Public Overrides Sub JournalizeDecision(ByVal agendaItemId As Integer)
