@@ -178,8 +178,13 @@ Namespace Model.Providers.Database.Agenda
             ' item id.
             cmd.Parameters.Add("@UserId", Data.SqlDbType.Int).Value = DatabaseProvider.CurrentUser.UserId
             cmd.CommandType = CommandType.StoredProcedure
-            cn.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                cn.Open()
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Dispose()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -224,8 +229,13 @@ Namespace Model.Providers.Database.Agenda
             cmd.Parameters.Add("@AgendaItemId", Data.SqlDbType.Int).Value = agendaItemId
             cmd.Parameters.Add("@UserId", Data.SqlDbType.Int).Value = DatabaseProvider.CurrentUser.UserId
             cmd.CommandType = CommandType.StoredProcedure
-            cn.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                cn.Open()
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Dispose()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -269,8 +279,13 @@ Namespace Model.Providers.Database.Agenda
             cmd.Parameters.Add("@AgendaItemId", Data.SqlDbType.Int).Value = agendaItemId
             cmd.Parameters.Add("@UserId", Data.SqlDbType.Int).Value = DatabaseProvider.CurrentUser.UserId
             cmd.CommandType = CommandType.StoredProcedure
-            cn.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                cn.Open()
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Dispose()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -323,8 +338,13 @@ Namespace Model.Providers.Database.Agenda
             cmd.Parameters.Add("@AgendaItemType", Data.SqlDbType.Int).Value = CInt(agendaType)
             cmd.Parameters.Add("@UserId", Data.SqlDbType.Int).Value = DatabaseProvider.CurrentUser.UserId
             cmd.CommandType = CommandType.StoredProcedure
-            cn.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                cn.Open()
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Dispose()
+                Throw
+            End Try
         End Function
 
         Public Overrides Function LoadSortedList(meetingId As Integer, agendaType As AgendaItemType, loadAttachments As Boolean) As GartaNiaObjectList(Of Model.Agenda.AgendaItemForMerge)
