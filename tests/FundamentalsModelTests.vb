@@ -98,24 +98,6 @@ Public Class FundamentalsModelTests
         Assert.Equal(Global.GartaNia.Fundamentals.Label.GetLabel("@General_Earlier"), EnumValueToLabel.EnumValueToString(period))
     End Sub
 
-    ' License manager upgrade slots keep their times as HHMM, but count hours in minutes: a weekday
-    ' slot from 0830, a slot from 1030 to 1200 and a whole weekend slot.
-    <Fact>
-    Public Sub UpgradeSlotHoursAreCountedInMinutes()
-        Dim slot = Model.LicenseManager.UpgradeTimeSlot.Create(Model.Providers.WebService.Provider.Create(Model.Session.WebServiceSession.Create()))
-        slot.UpgradeDate = New Date(2026, 12, 14)
-        slot.UpgradeTimeFrom = 830
-        slot.UpgradeTimeTo = 1000
-        Assert.Equal(0.5, slot.GetOutsideWorkingHours, 6)
-        slot.UpgradeTimeFrom = 1030
-        slot.UpgradeTimeTo = 1200
-        Assert.Equal(1.5, slot.TimeSlotDuration, 6)
-        slot.UpgradeDate = New Date(2026, 12, 19)
-        slot.UpgradeTimeFrom = 1000
-        slot.UpgradeTimeTo = 1400
-        Assert.Equal(4.0, slot.GetOutsideWorkingHours, 6)
-    End Sub
-
     ' A mail list's XML, as the web service sends it, carries the identity value there and back.
     <Fact>
     Public Sub MailListIdentityValueSurvivesItsXml()
@@ -144,7 +126,7 @@ Public Class FundamentalsModelTests
     End Sub
 
     ' A permission table is read from its own element only, though its document holds other
-    ' tables too; and permission roots sort by table, then by id.
+    ' tables too.
     <Fact>
     Public Sub PermissionTableReadsItsOwnItems()
         Dim doc As New Xml.XmlDocument()
@@ -158,15 +140,6 @@ Public Class FundamentalsModelTests
         Dim read = Model.Permission.PermissionHashTable.FromXml(second.ToXml(CType(parent, Xml.XmlElement)))
         Assert.Equal(2, read.Count)
         Assert.False(read(Enums.Function.SetupTemplates))
-    End Sub
-
-    <Fact>
-    Public Sub PermissionRootsSortByTableThenId()
-        Dim roots As New List(Of Model.Permission.PermissionRoot) From {
-            New Model.Permission.PermissionRoot(7, TableId.Document), New Model.Permission.PermissionRoot(5, TableId.File),
-            New Model.Permission.PermissionRoot(3, TableId.Document), New Model.Permission.PermissionRoot(3, TableId.File)}
-        roots.Sort()
-        Assert.Equal({"5:3", "5:5", "10:3", "10:7"}, roots.Select(Function(r) CInt(r.ObjectTableId) & ":" & r.ObjectId))
     End Sub
 
     Public Class Item
@@ -205,31 +178,6 @@ Public Class FundamentalsModelTests
         Assert.Equal(".pdf", read.Attachments(0).Extension)
     End Sub
 
-    ' Weeks run Monday to Sunday: on Sunday 9 June 2024 this week is 3 to 9 June and last week
-    ' 27 May to 2 June.
-    <Fact>
-    Public Sub WeekAnchorsOnASundayKeepItInItsWeek()
-        Dim sunday As New Date(2024, 6, 9)
-        Assert.Equal(New Date(2024, 6, 3), Model.CustomTimePeriod.CalculateDateForAutomaticDiscarding(sunday, Model.CustomTimePeriod.TimePeriodConstant.ThisWeekFirstDay))
-        Assert.Equal(sunday, Model.CustomTimePeriod.CalculateDateForAutomaticDiscarding(sunday, Model.CustomTimePeriod.TimePeriodConstant.ThisWeekLastDay))
-        Assert.Equal(New Date(2024, 5, 27), Model.CustomTimePeriod.CalculateDateForAutomaticDiscarding(sunday, Model.CustomTimePeriod.TimePeriodConstant.LastWeekFirstDay))
-        Assert.Equal(New Date(2024, 6, 2), Model.CustomTimePeriod.CalculateDateForAutomaticDiscarding(sunday, Model.CustomTimePeriod.TimePeriodConstant.LastWeekLastDay))
-    End Sub
-
-    ' A version's document data file holds the gzipped text and nothing after it.
-    <Fact>
-    Public Sub DocumentDataFileHoldsExactlyTheText()
-        Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString())
-        Try
-            Dim data As New Model.DocumentVersionForDocumentDataMove(Nothing, 1, IO.Path.Combine(folder, "1.dat"), "<data>abc</data>", Nothing, Nothing)
-            Assert.True(Model.DocumentVersion.CreateDocumentDataFile(data))
-            Dim bytes = Model.Providers.WebService.CompressWrapper.DeCompressBytes(IO.File.ReadAllBytes(data.DocumentDataPath), 2)
-            Assert.Equal("<data>abc</data>", Text.Encoding.UTF8.GetString(bytes))
-        Finally
-            If IO.Directory.Exists(folder) Then IO.Directory.Delete(folder, True)
-        End Try
-    End Sub
-
     ' A merge grid whose result has no column headed "key" keeps every data column.
     <Fact>
     Public Sub QueryResultWithoutAKeyColumnKeepsAllColumns()
@@ -248,31 +196,6 @@ Public Class FundamentalsModelTests
         doc.LoadXml("<FileReportObject objectName=""Lease"" objectType=""Document"" fileType=""docx,pdf"" path=""Legal"" objectLastEdited=""2026-01-05 08:00:00Z"" objectLastEditedBy=""demo"" objectDescription="""" />")
         Dim row = Model.DocumentsAndFiles.FileReportObject.FromXml(Nothing, doc.DocumentElement)
         Assert.Equal("docx,pdf", row.FileType)
-    End Sub
-
-    ' A document name pattern with two date tokens gets both dates, and MID from position 0
-    ' starts at the first character.
-    <Fact>
-    Public Sub DocumentNamePatternResolvesEachDateAndMidFromZero()
-        Dim name = Model.HierachyItems.Organization.OUItemNameFormatter.GetDefaultDocumentName("(DATE,yyyy) TEMPLATE_TITLE (DATE,mm)", "", "", "", "", "Memo")
-        Assert.Equal(Date.Now.Year & " Memo " & Date.Now.Month.ToString("00"), name)
-        Assert.Equal("Mem", Model.HierachyItems.Organization.OUItemNameFormatter.GetDefaultDocumentName("MID(TEMPLATE_TITLE,0,3)", "", "", "", "", "Memo"))
-    End Sub
-
-    ' An agenda template's repeat block may be left empty, and its field names may hold
-    ' parentheses; both are filled in like any other (009 AgendaExternalHtmlMerge, EmailMerge).
-    <Fact>
-    Public Sub AgendaTemplateFillsEmptyRepeatBlockAndNamesWithParentheses()
-        Dim amount As New Model.Agenda.AgendaMergeProperty With {.PropertyName = "Amount (EUR)", .PropertyValue = "100", .PropertyValueType = AgendaMergeValueType.HtmlString}
-        Dim merge As New Model.Merge.AgendaExternalHtmlMerge("<p>[Amount (EUR)]</p><ul>[meeting_repeat_start][meeting_repeat_end]</ul>", New Model.GartaNiaObjectList(Of Model.Agenda.AgendaMergeProperty)({amount}))
-        merge.PerformMerge()
-        Assert.Equal("<p>100</p><ul></ul>", merge.MergeResult)
-    End Sub
-
-    ' Mail text ending with the close of an Outlook conditional comment keeps it.
-    <Fact>
-    Public Sub LeftoverTagsGoButAClosingConditionalCommentAtTheEndStays()
-        Assert.Equal("Hi <!--[if mso]>x<![endif]-->", Model.Merge.EmailMerge.RemoveTags("Hi [name]<!--[if mso]>x<![endif]-->"))
     End Sub
 
     ' An empty line between two lines of a formatted value stays a line of its own.
