@@ -98,6 +98,50 @@ Public Class FundamentalsModelTests
         Assert.Equal(Global.GartaNia.Fundamentals.Label.GetLabel("@General_Earlier"), EnumValueToLabel.EnumValueToString(period))
     End Sub
 
+    ' A mail list's XML, as the web service sends it, carries the identity value there and back.
+    <Fact>
+    Public Sub MailListIdentityValueSurvivesItsXml()
+        Dim provider = Model.Providers.WebService.Provider.Create(Model.Session.WebServiceSession.Create())
+        Dim mailList = Model.MailList.DocumentMailList.Create(provider)
+        mailList.IdentityValue = "0101701234"
+        Dim written As New Xml.XmlDocument()
+        written.LoadXml("<list />")
+        Assert.Equal("0101701234", Model.MailList.DocumentMailList.FromXml(provider, mailList.ToXml(written.DocumentElement)).IdentityValue)
+    End Sub
+
+    ' A user's picture is cropped to a circle once: the crop is recorded on the copy, not on its
+    ' source, and a resize of the cropped copy still counts as cropped.
+    <Fact>
+    Public Sub CircleCropIsRecordedOnTheCopyAndKeptByAResize()
+        Using source As New Drawing.Bitmap(16, 16)
+            Model.ImageTransformHistory.BitmapCopyTagAndAddNewAction(Nothing, Nothing, source, Model.TransformAction.ActionType.LoadThumbByRecordId)
+            Using cropped = Model.Imaging.ImageCropToCircleByAntiAlias(Nothing, source, TableId.E_User_23)
+                Assert.True(Model.ImageTransformHistory.IsAlreadyCroppedToCircle(Nothing, cropped))
+                Assert.False(Model.ImageTransformHistory.IsAlreadyCroppedToCircle(Nothing, source))
+                Using resized = Model.Imaging.FitImage(Nothing, cropped, New Drawing.Size(32, 32), Model.Imaging.ImageFitOptions.GrowAndShrink, Drawing.Color.White)
+                    Assert.True(Model.ImageTransformHistory.IsAlreadyCroppedToCircle(Nothing, resized))
+                End Using
+            End Using
+        End Using
+    End Sub
+
+    ' A permission table is read from its own element only, though its document holds other
+    ' tables too.
+    <Fact>
+    Public Sub PermissionTableReadsItsOwnItems()
+        Dim doc As New Xml.XmlDocument()
+        Dim parent = doc.AppendChild(doc.CreateElement("tables"))
+        Dim first As New Model.Permission.PermissionHashTable()
+        first.Add(Enums.Function.SetupTemplates, True)
+        Dim second As New Model.Permission.PermissionHashTable()
+        second.Add(Enums.Function.SetupTemplates, False)
+        second.Add(Enums.Function.ModuleLogViewer, True)
+        first.ToXml(CType(parent, Xml.XmlElement))
+        Dim read = Model.Permission.PermissionHashTable.FromXml(second.ToXml(CType(parent, Xml.XmlElement)))
+        Assert.Equal(2, read.Count)
+        Assert.False(read(Enums.Function.SetupTemplates))
+    End Sub
+
     Public Class Item
         Public Property Id As Integer
         Public Property Name As String
@@ -110,6 +154,93 @@ Public Class FundamentalsModelTests
         Assert.False(list.ContainsId(5))
         list.Sort("Name", ListSortDirection.Descending)
         Assert.Equal("1;3;2", list.GetIdsToString())
+    End Sub
+
+    ' Text bound for XML or the database loses only what XML cannot hold: an emoji (a surrogate
+    ' pair) stays whole, and a bare file name gets no directory part.
+    <Fact>
+    Public Sub TextFunctionsKeepAnEmojiAndABareFileName()
+        Dim text = "Budget " & Char.ConvertFromUtf32(&H1F600) & " 2026"
+        Assert.Equal(text, Global.GartaNia.Fundamentals.Functions.String.RemoveIllegalXMLChars(text))
+        Assert.Equal("notes.txt", Global.GartaNia.Fundamentals.Functions.String.CutLongPath("notes.txt"))
+    End Sub
+
+    ' Agenda merge data travels as XML: an item and its attachments keep their extensions.
+    <Fact>
+    Public Sub AgendaMergeItemAndItsAttachmentKeepTheirExtensionThroughXml()
+        Dim item As New Model.Agenda.AgendaItemForMerge With {.Title = "Budget", .Extension = ".docx"}
+        item.Attachments.Add(New Model.Agenda.AgendaAttachmentForMerge With {.Title = "Annex", .Extension = ".pdf"})
+        Dim doc As New System.Xml.XmlDocument()
+        Dim root = doc.CreateElement("items")
+        doc.AppendChild(root)
+        Dim read = Model.Agenda.AgendaItemForMerge.FromXml(item.ToXml(root))
+        Assert.Equal(".docx", read.Extension)
+        Assert.Equal(".pdf", read.Attachments(0).Extension)
+    End Sub
+
+    ' A merge grid whose result has no column headed "key" keeps every data column.
+    <Fact>
+    Public Sub QueryResultWithoutAKeyColumnKeepsAllColumns()
+        Dim result = Model.DatabaseConnection.QueryResultItem.Create(Nothing)
+        result.Values.Add(New List(Of String) From {"Name", "City"})
+        result.Values.Add(New List(Of String) From {"A", "Oslo"})
+        Dim grid = result.GetQueryResultItemWithoutKeyColumnAndHeaders()
+        Assert.Equal({"A", "Oslo"}, grid.Values.Single())
+    End Sub
+
+    ' A report row read back from its XML keeps its file types, so it is reported as a file with
+    ' its extensions and not as a folder.
+    <Fact>
+    Public Sub FileReportRowKeepsItsFileTypesFromXml()
+        Dim doc As New Xml.XmlDocument()
+        doc.LoadXml("<FileReportObject objectName=""Lease"" objectType=""Document"" fileType=""docx,pdf"" path=""Legal"" objectLastEdited=""2026-01-05 08:00:00Z"" objectLastEditedBy=""demo"" objectDescription="""" />")
+        Dim row = Model.DocumentsAndFiles.FileReportObject.FromXml(Nothing, doc.DocumentElement)
+        Assert.Equal("docx,pdf", row.FileType)
+    End Sub
+
+    ' An empty line between two lines of a formatted value stays a line of its own.
+    <Fact>
+    Public Sub FormattedTextKeepsEmptyLines()
+        Dim pieces = Model.Merge.FormattedText.GetFormattedStringsList("<b>a" & vbCrLf & vbCrLf & "b</b>")
+        Assert.Equal({"a", vbCrLf, vbCrLf, "b"}, pieces.Select(Function(p) p.Text))
+    End Sub
+
+    <Fact>
+    Public Sub FieldKeepsItsFlagsInsideANamedElement()
+        Dim provider = Model.Providers.WebService.Provider.Create(Model.Session.WebServiceSession.Create())
+        Dim field As New Model.MetaForms.Field(provider, Enums.Designer.BaseFieldType.Text) With {.Name = "Amount", .Description = "Net amount", .UseInSearch = True}
+        Dim document As New System.Xml.XmlDocument()
+        document.AppendChild(document.CreateElement("item"))
+        field.ToXml(document.DocumentElement, "metaField")
+        Dim read = Model.MetaForms.Field.FromXml(provider, document.DocumentElement, "metaField")
+        Assert.Equal("Net amount", read.Description)
+        Assert.True(read.UseInSearch)
+    End Sub
+
+    <Fact>
+    Public Sub InvoiceApprovalNotificationReadsAsATaskWithItsCreatorName()
+        Dim provider = Model.Providers.WebService.Provider.Create(Model.Session.WebServiceSession.Create())
+        Dim sent = DirectCast(Model.Notification.Notification.Create(provider, Model.Notification.Notification.NotificationType.InvoiceApprovalNotification), Model.Notification.TaskNotification)
+        sent.TaskTypeName = "Approve invoice"
+        Dim document As New System.Xml.XmlDocument()
+        document.AppendChild(document.CreateElement("notifications"))
+        Dim element = sent.ToXml(document.DocumentElement)
+        element.SetAttribute("createdBy_DisplayName", "Demo User")
+        Dim read = Model.Notification.Notification.FromXml(provider, element)
+        Assert.Equal("Approve invoice", Assert.IsType(Of Model.Notification.TaskNotification)(read).TaskTypeName)
+        Assert.Equal("Demo User", read.CreatedBy_DisplayName)
+    End Sub
+
+    <Fact>
+    Public Sub FileNodeStandsForItsRecordAndKeepsItsParentFile()
+        Dim provider = Model.Providers.WebService.Provider.Create(Model.Session.WebServiceSession.Create())
+        Dim record = Model.File.Create(provider)
+        record.Id = 100
+        record.ParentFileId = 10
+        record.HasNotes = False
+        Dim node = Model.Nodes.File.Create(record)
+        Assert.Equal(100, node.Id)
+        Assert.Equal(10, node.ConvertToFile().ParentFileId)
     End Sub
 
 End Class

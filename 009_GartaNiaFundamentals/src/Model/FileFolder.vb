@@ -475,9 +475,8 @@ Namespace Model
                 If folder.Type <> fileFolderType Then
                     folder.Name = GetFileFolderName(provider, parentFolderId, parentFolderType, fileFolderName, suffixNumber)
                     folder.Save()
-                    ' The folder kind is passed as Regular here, not the caller's isImageFolder
-                    ' value.
-                    Return GetByParentAndPath(provider, parentFolderId, parentFolderType, fileFolderName, FolderTypes.Regular, fileFolderType, False)
+                    ' The caller's isImageFolder value is passed on as the folder kind.
+                    Return GetByParentAndPath(provider, parentFolderId, parentFolderType, fileFolderName, isImageFolder, fileFolderType, False)
                 Else
                     Return folder
                 End If
@@ -676,7 +675,7 @@ Namespace Model
                 .OUId = GetInteger(currentElement, "ouId")
                 .Name = GetString(currentElement, "name")
                 .Description = GetString(currentElement, "description")
-                .Sort = GetInteger(currentElement, "sort")
+                .Sort = GetDouble(currentElement, "sort")
                 .Guid = GetString(currentElement, "guid")
                 .Created = GetDate(currentElement, "created")
                 .CreatedBy = GetInteger(currentElement, "createdBy")

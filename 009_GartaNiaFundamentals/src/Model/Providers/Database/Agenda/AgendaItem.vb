@@ -244,7 +244,12 @@ Namespace Model.Providers.Database.Agenda
 
       sqlConnection.Open()
 
-      Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        sqlConnection.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
@@ -313,7 +318,12 @@ Namespace Model.Providers.Database.Agenda
 
       sqlConnection.Open()
 
-      Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        sqlConnection.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
@@ -328,8 +338,11 @@ Namespace Model.Providers.Database.Agenda
       sqlCommand.CommandType = CommandType.StoredProcedure
 
       sqlConnection.Open()
-      sqlCommand.ExecuteNonQuery()
-      sqlConnection.Close()
+      Try
+        sqlCommand.ExecuteNonQuery()
+      Finally
+        sqlConnection.Close()
+      End Try
     End Sub
 
     ''' <summary>
@@ -344,8 +357,11 @@ Namespace Model.Providers.Database.Agenda
       sqlCommand.CommandType = CommandType.StoredProcedure
 
       sqlConnection.Open()
-      sqlCommand.ExecuteNonQuery()
-      sqlConnection.Close()
+      Try
+        sqlCommand.ExecuteNonQuery()
+      Finally
+        sqlConnection.Close()
+      End Try
     End Sub
 
     Public Overrides Sub SaveSorting(agendaItemId As Integer, sorting As Integer)
@@ -462,7 +478,12 @@ Namespace Model.Providers.Database.Agenda
 
       sqlConnection.Open()
 
-      Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        sqlConnection.Close()
+        Throw
+      End Try
     End Function
 
     Public Overrides Function ImportFixedItem(meetingId As Integer, item As Model.Agenda.FixedAgendaItemForImport) As Integer
@@ -536,7 +557,12 @@ Namespace Model.Providers.Database.Agenda
 
       sqlConnection.Open()
 
-      Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        sqlConnection.Close()
+        Throw
+      End Try
     End Function
 
     Public Overrides Sub JournalizeDecision(ByVal agendaItemId As Integer)
