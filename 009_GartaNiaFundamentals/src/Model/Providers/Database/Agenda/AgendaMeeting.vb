@@ -223,12 +223,17 @@ Namespace Model.Providers.Database.Agenda
 			Dim conn As New SqlConnection(DatabaseProvider.ConnectionString)
 			Dim comm As New SqlCommand("AgendaMeeting_LoadAll", conn)
 			comm.CommandType = CommandType.StoredProcedure
-			conn.Open()
-			' CommandBehavior.CloseConnection ties the connection's lifetime to the reader.
-			' Closing the reader also closes conn, and nothing else here keeps a reference to it.
-			' The caller must therefore close what it gets back, as each Load method does in its
-			' Finally.
-			Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				conn.Open()
+				' CommandBehavior.CloseConnection ties the connection's lifetime to the reader.
+				' Closing the reader also closes conn, and nothing else here keeps a reference to it.
+				' The caller must therefore close what it gets back, as each Load method does in its
+				' Finally.
+				Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				conn.Close()
+				Throw
+			End Try
 		End Function
 		''' <summary>
 		''' Typed view over the rows of AgendaMeeting_LoadAll. Each property reads the current row
@@ -494,8 +499,13 @@ Namespace Model.Providers.Database.Agenda
 			Dim comm As New SqlCommand("AgendaMeeting_LoadUpcoming", conn)
 			comm.Parameters.Add("@committeeId", SqlDbType.Int).Value = committeeId
 			comm.CommandType = CommandType.StoredProcedure
-			conn.Open()
-			Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				conn.Open()
+				Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				conn.Close()
+				Throw
+			End Try
 		End Function
 		''' <summary>
 		''' Typed view over AgendaMeeting_LoadUpcoming. It adds item counts, decision count and
@@ -796,8 +806,13 @@ Namespace Model.Providers.Database.Agenda
 			Dim comm As New SqlCommand("AgendaMeeting_LoadCompleted", conn)
 			comm.Parameters.Add("@committeeId", SqlDbType.Int).Value = committeeId
 			comm.CommandType = CommandType.StoredProcedure
-			conn.Open()
-			Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				conn.Open()
+				Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				conn.Close()
+				Throw
+			End Try
 		End Function
 		''' <summary>
 		''' Typed view over AgendaMeeting_LoadCompleted, with the same columns as the upcoming
@@ -1048,8 +1063,13 @@ Namespace Model.Providers.Database.Agenda
 			Dim comm As New SqlCommand("AgendaMeeting_LoadYearsByCommitteeId", conn)
 			comm.Parameters.Add("@CommitteeId", SqlDbType.Int).Value = committeeId
 			comm.CommandType = CommandType.StoredProcedure
-			conn.Open()
-			Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				conn.Open()
+				Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				conn.Close()
+				Throw
+			End Try
 		End Function
 		''' <summary>
 		''' Reads a single integer column per row.
@@ -1129,8 +1149,13 @@ Namespace Model.Providers.Database.Agenda
 			Dim comm As New SqlCommand("AgendaMeeting_LoadByCommitteeId", conn)
 			comm.Parameters.Add("@CommitteeId", SqlDbType.Int).Value = committeeId
 			comm.CommandType = CommandType.StoredProcedure
-			conn.Open()
-			Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				conn.Open()
+				Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				conn.Close()
+				Throw
+			End Try
 		End Function
 		''' <summary>
 		''' Typed view over AgendaMeeting_LoadByCommitteeId, with the same columns as LoadAll.
@@ -1370,8 +1395,13 @@ Namespace Model.Providers.Database.Agenda
 			comm.Parameters.Add("@CommitteeId", SqlDbType.Int).Value = committeeId
 			comm.Parameters.Add("@Year", SqlDbType.Int).Value = year
 			comm.CommandType = CommandType.StoredProcedure
-			conn.Open()
-			Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				conn.Open()
+				Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				conn.Close()
+				Throw
+			End Try
 		End Function
 		''' <summary>
 		''' Typed view over AgendaMeeting_LoadByCommitteeIdAndYear.
@@ -1640,8 +1670,13 @@ Namespace Model.Providers.Database.Agenda
 			Dim comm As New SqlCommand("AgendaMeeting_LoadById", conn)
 			comm.Parameters.Add("@meetingId", SqlDbType.Int).Value = meetingId
 			comm.CommandType = CommandType.StoredProcedure
-			conn.Open()
-			Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				conn.Open()
+				Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				conn.Close()
+				Throw
+			End Try
 		End Function
 		''' <summary>
 		''' Typed view over AgendaMeeting_LoadById. It has all upcoming columns plus the External
@@ -1956,8 +1991,13 @@ Namespace Model.Providers.Database.Agenda
 			Dim comm As New SqlCommand("AgendaMeeting_LoadAvailableForAgendaItemMovement", conn)
 			comm.Parameters.Add("@committeeId", SqlDbType.Int).Value = committeeId
 			comm.CommandType = CommandType.StoredProcedure
-			conn.Open()
-			Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				conn.Open()
+				Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				conn.Close()
+				Throw
+			End Try
 		End Function
 		''' <summary>
 		''' Typed view over AgendaMeeting_LoadAvailableForAgendaItemMovement, with the same columns
@@ -2231,8 +2271,13 @@ Namespace Model.Providers.Database.Agenda
 			Dim conn As New SqlConnection(DatabaseProvider.ConnectionString)
 			Dim comm As New SqlCommand("AgendaEmailNotification_LoadItemsForSend", conn)
 			comm.CommandType = CommandType.StoredProcedure
-			conn.Open()
-			Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				conn.Open()
+				Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				conn.Close()
+				Throw
+			End Try
 		End Function
 		Private Sub FillProperties(ByVal ObjectData As Model.Agenda.EmailNotification, ByVal dr As EmailNotificationLoadForSend)
 			ObjectData.Id = dr.Id
