@@ -89,9 +89,12 @@ Namespace Model.Providers.Database.Agenda
 
             cm.Parameters.Add("@AgendaNoteId", SqlDbType.Int).Value = agendaNoteId
             cm.CommandType = CommandType.StoredProcedure
-            cn.Open()
-            cm.ExecuteNonQuery()
-            cn.Close()
+            Try
+                cn.Open()
+                cm.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
         End Sub
 
         ''' <summary>
@@ -137,7 +140,12 @@ Namespace Model.Providers.Database.Agenda
             cn.Open()
 
             ' The caller owns the returned reader and must close it to release the connection.
-            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
