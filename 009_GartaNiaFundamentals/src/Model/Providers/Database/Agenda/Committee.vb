@@ -665,7 +665,12 @@ Namespace Model.Providers.Database.Agenda
 
       ' CloseConnection ties the connection's lifetime to the reader. Closing the reader closes
       ' the connection. If the reader is never closed, the connection is not returned to the pool.
-      Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        cn.Close()
+        Throw
+      End Try
     End Function
 
 #End Region
@@ -789,7 +794,12 @@ Namespace Model.Providers.Database.Agenda
 
       cn.Open()
 
-      Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        cn.Close()
+        Throw
+      End Try
     End Function
 
 #End Region
@@ -812,9 +822,11 @@ Namespace Model.Providers.Database.Agenda
       sqlCmd.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
       sqlCmd.CommandType = CommandType.StoredProcedure
       sc.Open()
-      sqlCmd.ExecuteNonQuery()
-
-      sc.Close()
+      Try
+        sqlCmd.ExecuteNonQuery()
+      Finally
+        sc.Close()
+      End Try
 
       ' The return value is kept in the parameter after the connection is closed, so reading it
       ' after Close is valid.
