@@ -124,7 +124,12 @@ Public Class CommitteeMember
         connection.Open()
         ' CloseConnection ties the connection to the reader. The caller must close the reader, as
         ' LoadByCommiteeId does in its Finally block.
-        Return command.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            connection.Close()
+            Throw
+        End Try
     End Function
 
 #End Region
