@@ -177,11 +177,14 @@ Public Class Folder
         command.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
 
         command.CommandType = CommandType.StoredProcedure
-        connection.Open()
-        command.ExecuteNonQuery()
-        ' Closing before reading the result is fine, because the return value parameter is filled
-        ' when ExecuteNonQuery returns.
-        connection.Close()
+        Try
+            connection.Open()
+            command.ExecuteNonQuery()
+        Finally
+            ' Closing before reading the result is fine, because the return value parameter is filled
+            ' when ExecuteNonQuery returns.
+            connection.Close()
+        End Try
 
         ' A nonzero RETURN value gives True and zero gives False.
         Dim result As Boolean = CType(command.Parameters("@ReturnId").Value, Boolean)
@@ -223,7 +226,12 @@ Public Class Folder
         connection.Open()
         ' The connection closes when the reader is closed, which LoadById does in its Finally
         ' block.
-        Return command.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            connection.Close()
+            Throw
+        End Try
     End Function
 
 
