@@ -101,18 +101,24 @@ Namespace Model.Providers.Database.Alert
         .Add("@AlertId", SqlDbType.Int).Value = alertId
       End With
       cmd.CommandType = CommandType.StoredProcedure
-      con.Open()
-      cmd.ExecuteNonQuery()
-      con.Close()
+      Try
+        con.Open()
+        cmd.ExecuteNonQuery()
+      Finally
+        con.Close()
+      End Try
     End Sub
 
     Public Overrides Sub DeleteExpiredAlerts()
       Dim con As New Microsoft.Data.SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
       Dim cmd As New Microsoft.Data.SqlClient.SqlCommand("Alert_DeleteExpiredAlerts", con)
       cmd.CommandType = CommandType.StoredProcedure
-      con.Open()
-      cmd.ExecuteNonQuery()
-      con.Close()
+      Try
+        con.Open()
+        cmd.ExecuteNonQuery()
+      Finally
+        con.Close()
+      End Try
     End Sub
 
     ''' <summary>
@@ -129,9 +135,12 @@ Namespace Model.Providers.Database.Alert
 
       cmd.CommandType = CommandType.StoredProcedure
 
-      con.Open()
-      cmd.ExecuteNonQuery()
-      con.Close()
+      Try
+        con.Open()
+        cmd.ExecuteNonQuery()
+      Finally
+        con.Close()
+      End Try
     End Sub
 
     ''' <summary>
@@ -149,9 +158,12 @@ Namespace Model.Providers.Database.Alert
 
       cmd.CommandType = CommandType.StoredProcedure
 
-      con.Open()
-      cmd.ExecuteNonQuery()
-      con.Close()
+      Try
+        con.Open()
+        cmd.ExecuteNonQuery()
+      Finally
+        con.Close()
+      End Try
     End Sub
 
     ''' <summary>
@@ -236,8 +248,10 @@ Namespace Model.Providers.Database.Alert
     ''' </summary>
     Public Overrides Function LoadById(alertId As Integer) As GartaNia.Fundamentals.Model.Alert.Alert
       Dim dr As AlertLoadById = Nothing
+      Dim reader As Microsoft.Data.SqlClient.SqlDataReader = Nothing
       Try
-        dr = New AlertLoadById(AlertLoadById_DR(alertId))
+        reader = AlertLoadById_DR(alertId)
+        dr = New AlertLoadById(reader)
         If dr.Read Then
           Dim eventType As AlertEventType = (dr.EventType)
           ' Create must run before FillProperties, because the model subtype depends on the event
@@ -248,6 +262,8 @@ Namespace Model.Providers.Database.Alert
       Finally
         If dr IsNot Nothing Then
           dr.Close()
+        ElseIf reader IsNot Nothing Then
+          reader.Close()
         End If
       End Try
     End Function
@@ -291,9 +307,15 @@ Namespace Model.Providers.Database.Alert
 
       cmd.CommandType = CommandType.StoredProcedure
       con.Open()
-      ' CommandBehavior.CloseConnection ties the connection to the reader. The connection is
-      ' released only when the reader is closed, which the caller does in its Finally block.
-      Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      ' CommandBehavior.CloseConnection ties the connection to the reader. Once the reader is
+      ' returned, the connection is released when the reader is closed, which the caller does in
+      ' its Finally block.
+      Try
+        Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        con.Close()
+        Throw
+      End Try
     End Function
 
 
@@ -449,8 +471,10 @@ Namespace Model.Providers.Database.Alert
     Public Overrides Function LoadNew() As GartaNiaObjectList(Of Model.Alert.Alert)
       LoadNew = New GartaNiaObjectList(Of Model.Alert.Alert)
       Dim dr As AlertLoadNew = Nothing
+      Dim reader As Microsoft.Data.SqlClient.SqlDataReader = Nothing
       Try
-        dr = New AlertLoadNew(AlertLoadNew_DR)
+        reader = AlertLoadNew_DR
+        dr = New AlertLoadNew(reader)
         Do While dr.Read
           Dim eventType As AlertEventType = (dr.EventType)
           Dim objectData As Model.Alert.Alert = Model.Alert.Alert.Create(DatabaseProvider, eventType)
@@ -460,6 +484,8 @@ Namespace Model.Providers.Database.Alert
       Finally
         If dr IsNot Nothing Then
           dr.Close()
+        ElseIf reader IsNot Nothing Then
+          reader.Close()
         End If
       End Try
     End Function
@@ -500,7 +526,12 @@ Namespace Model.Providers.Database.Alert
       End With
       cmd.CommandType = CommandType.StoredProcedure
       con.Open()
-      AlertLoadNew_DR = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        AlertLoadNew_DR = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        con.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
@@ -644,8 +675,10 @@ Namespace Model.Providers.Database.Alert
       LoadActiveDesktop = New GartaNiaObjectList(Of Model.Alert.Alert)
 
       Dim dr As AlertLoadActiveDesktop = Nothing
+      Dim reader As Microsoft.Data.SqlClient.SqlDataReader = Nothing
       Try
-        dr = New AlertLoadActiveDesktop(AlertLoadActiveDesktop_DR)
+        reader = AlertLoadActiveDesktop_DR
+        dr = New AlertLoadActiveDesktop(reader)
         Do While dr.Read
 
           Dim eventType As AlertEventType = (dr.EventType)
@@ -679,6 +712,8 @@ Namespace Model.Providers.Database.Alert
       Finally
         If dr IsNot Nothing Then
           dr.Close()
+        ElseIf reader IsNot Nothing Then
+          reader.Close()
         End If
       End Try
     End Function
@@ -711,7 +746,12 @@ Namespace Model.Providers.Database.Alert
       End With
       cmd.CommandType = CommandType.StoredProcedure
       con.Open()
-      AlertLoadActiveDesktop_DR = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        AlertLoadActiveDesktop_DR = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        con.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
@@ -801,8 +841,10 @@ Namespace Model.Providers.Database.Alert
       LoadActiveMobile = New GartaNiaObjectList(Of Model.Alert.Alert)
 
       Dim dr As AlertLoadActiveMobile = Nothing
+      Dim reader As Microsoft.Data.SqlClient.SqlDataReader = Nothing
       Try
-        dr = New AlertLoadActiveMobile(AlertLoadActiveMobile_DR)
+        reader = AlertLoadActiveMobile_DR
+        dr = New AlertLoadActiveMobile(reader)
         Do While dr.Read
 
           Dim eventType As AlertEventType = (dr.EventType)
@@ -814,6 +856,8 @@ Namespace Model.Providers.Database.Alert
       Finally
         If dr IsNot Nothing Then
           dr.Close()
+        ElseIf reader IsNot Nothing Then
+          reader.Close()
         End If
       End Try
     End Function
@@ -842,7 +886,12 @@ Namespace Model.Providers.Database.Alert
       Dim cmd As New Microsoft.Data.SqlClient.SqlCommand("Alert_LoadActiveMobile", con)
       cmd.CommandType = CommandType.StoredProcedure
       con.Open()
-      AlertLoadActiveMobile_DR = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        AlertLoadActiveMobile_DR = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        con.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
@@ -931,8 +980,10 @@ Namespace Model.Providers.Database.Alert
       LoadActive = New GartaNiaObjectList(Of Model.Alert.Alert)
 
       Dim dr As AlertLoadActive = Nothing
+      Dim reader As Microsoft.Data.SqlClient.SqlDataReader = Nothing
       Try
-        dr = New AlertLoadActive(AlertLoadActive_DR(updateShowTime:=updateShowTime))
+        reader = AlertLoadActive_DR(updateShowTime:=updateShowTime)
+        dr = New AlertLoadActive(reader)
         Do While dr.Read
 
           Dim eventType As AlertEventType = (dr.EventType)
@@ -946,6 +997,8 @@ Namespace Model.Providers.Database.Alert
       Finally
         If dr IsNot Nothing Then
           dr.Close()
+        ElseIf reader IsNot Nothing Then
+          reader.Close()
         End If
       End Try
     End Function
@@ -998,7 +1051,12 @@ Namespace Model.Providers.Database.Alert
       End With
       cmd.CommandType = CommandType.StoredProcedure
       con.Open()
-      AlertLoadActive_DR = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        AlertLoadActive_DR = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        con.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
@@ -1132,8 +1190,10 @@ Namespace Model.Providers.Database.Alert
     Public Overrides Function LoadSnoozed() As GartaNiaObjectList(Of Model.Alert.Alert)
       LoadSnoozed = New GartaNiaObjectList(Of Model.Alert.Alert)
       Dim dr As AlertLoadSnoozed = Nothing
+      Dim reader As Microsoft.Data.SqlClient.SqlDataReader = Nothing
       Try
-        dr = New AlertLoadSnoozed(AlertLoadSnoozed_DR)
+        reader = AlertLoadSnoozed_DR
+        dr = New AlertLoadSnoozed(reader)
         Do While dr.Read
           Dim eventType As AlertEventType = (dr.EventType)
           Dim objectData As Model.Alert.Alert = Model.Alert.Alert.Create(DatabaseProvider, eventType)
@@ -1143,6 +1203,8 @@ Namespace Model.Providers.Database.Alert
       Finally
         If dr IsNot Nothing Then
           dr.Close()
+        ElseIf reader IsNot Nothing Then
+          reader.Close()
         End If
       End Try
     End Function
@@ -1173,7 +1235,12 @@ Namespace Model.Providers.Database.Alert
       End With
       cmd.CommandType = CommandType.StoredProcedure
       con.Open()
-      AlertLoadSnoozed_DR = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        AlertLoadSnoozed_DR = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        con.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
@@ -1266,8 +1333,10 @@ Namespace Model.Providers.Database.Alert
     Public Overrides Function LoadCompleted() As GartaNiaObjectList(Of Model.Alert.Alert)
       LoadCompleted = New GartaNiaObjectList(Of Model.Alert.Alert)
       Dim dr As AlertLoadCompleted = Nothing
+      Dim reader As Microsoft.Data.SqlClient.SqlDataReader = Nothing
       Try
-        dr = New AlertLoadCompleted(AlertLoadCompleted_DR)
+        reader = AlertLoadCompleted_DR
+        dr = New AlertLoadCompleted(reader)
         Do While dr.Read
           Dim eventType As AlertEventType = (dr.EventType)
           Dim objectData As Model.Alert.Alert = Model.Alert.Alert.Create(DatabaseProvider, eventType)
@@ -1277,6 +1346,8 @@ Namespace Model.Providers.Database.Alert
       Finally
         If dr IsNot Nothing Then
           dr.Close()
+        ElseIf reader IsNot Nothing Then
+          reader.Close()
         End If
       End Try
     End Function
@@ -1308,7 +1379,12 @@ Namespace Model.Providers.Database.Alert
       End With
       cmd.CommandType = CommandType.StoredProcedure
       con.Open()
-      AlertLoadCompleted_DR = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        AlertLoadCompleted_DR = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        con.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
@@ -1405,8 +1481,10 @@ Namespace Model.Providers.Database.Alert
     Public Overrides Function LoadByEventAndUser(userId As Integer, eventNodeType As NodeType, eventRecordId As Integer) As GartaNiaObjectList(Of Model.Alert.Alert)
       LoadByEventAndUser = New GartaNiaObjectList(Of Model.Alert.Alert)
       Dim dr As AlertLoadByEventAndUser = Nothing
+      Dim reader As Microsoft.Data.SqlClient.SqlDataReader = Nothing
       Try
-        dr = New AlertLoadByEventAndUser(AlertLoadByEventAndUser_DR(userId, eventNodeType, eventRecordId))
+        reader = AlertLoadByEventAndUser_DR(userId, eventNodeType, eventRecordId)
+        dr = New AlertLoadByEventAndUser(reader)
         Do While dr.Read
           Dim eventType As AlertEventType = (dr.EventType)
           Dim objectData As Model.Alert.Alert = Model.Alert.Alert.Create(DatabaseProvider, eventType)
@@ -1416,6 +1494,8 @@ Namespace Model.Providers.Database.Alert
       Finally
         If dr IsNot Nothing Then
           dr.Close()
+        ElseIf reader IsNot Nothing Then
+          reader.Close()
         End If
       End Try
     End Function
@@ -1455,7 +1535,12 @@ Namespace Model.Providers.Database.Alert
       End With
       cmd.CommandType = CommandType.StoredProcedure
       con.Open()
-      AlertLoadByEventAndUser_DR = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        AlertLoadByEventAndUser_DR = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        con.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
@@ -1600,9 +1685,12 @@ Namespace Model.Providers.Database.Alert
         .Add("@AlertId", SqlDbType.Int).Value = alertId
       End With
       cmd.CommandType = CommandType.StoredProcedure
-      con.Open()
-      cmd.ExecuteNonQuery()
-      con.Close()
+      Try
+        con.Open()
+        cmd.ExecuteNonQuery()
+      Finally
+        con.Close()
+      End Try
     End Sub
 
     Public Overrides Sub Unpin(alertId As Integer)
@@ -1612,9 +1700,12 @@ Namespace Model.Providers.Database.Alert
         .Add("@AlertId", SqlDbType.Int).Value = alertId
       End With
       cmd.CommandType = CommandType.StoredProcedure
-      con.Open()
-      cmd.ExecuteNonQuery()
-      con.Close()
+      Try
+        con.Open()
+        cmd.ExecuteNonQuery()
+      Finally
+        con.Close()
+      End Try
     End Sub
 
     Public Overrides Sub Complete(alertId As Integer)
@@ -1624,9 +1715,12 @@ Namespace Model.Providers.Database.Alert
         .Add("@AlertId", SqlDbType.Int).Value = alertId
       End With
       cmd.CommandType = CommandType.StoredProcedure
-      con.Open()
-      cmd.ExecuteNonQuery()
-      con.Close()
+      Try
+        con.Open()
+        cmd.ExecuteNonQuery()
+      Finally
+        con.Close()
+      End Try
     End Sub
 
     ''' <summary>
@@ -1654,9 +1748,12 @@ Namespace Model.Providers.Database.Alert
         .Add("@AlertId", SqlDbType.Int).Value = alertId
       End With
       cmd.CommandType = CommandType.StoredProcedure
-      con.Open()
-      cmd.ExecuteNonQuery()
-      con.Close()
+      Try
+        con.Open()
+        cmd.ExecuteNonQuery()
+      Finally
+        con.Close()
+      End Try
     End Sub
 
     Public Overrides Sub Snooze(alertId As Integer, newShowTime As Date)
@@ -1667,9 +1764,12 @@ Namespace Model.Providers.Database.Alert
         .Add("@NewShowTime", SqlDbType.DateTime).Value = GartaNia.Fundamentals.Functions.DateTime.GetSqlDateOrDBNull(newShowTime)
       End With
       cmd.CommandType = CommandType.StoredProcedure
-      con.Open()
-      cmd.ExecuteNonQuery()
-      con.Close()
+      Try
+        con.Open()
+        cmd.ExecuteNonQuery()
+      Finally
+        con.Close()
+      End Try
     End Sub
 
     Public Overrides Function LoadForAlertExplorer(nodeType As NodeType, itemsPerPage As Integer) As GartaNiaObjectList(Of Model.Alert.Alert)
@@ -1689,9 +1789,12 @@ Namespace Model.Providers.Database.Alert
       End With
 
       cmd.CommandType = CommandType.StoredProcedure
-      con.Open()
-      cmd.ExecuteNonQuery()
-      con.Close()
+      Try
+        con.Open()
+        cmd.ExecuteNonQuery()
+      Finally
+        con.Close()
+      End Try
     End Sub
 
     ''' <summary>
@@ -1708,9 +1811,12 @@ Namespace Model.Providers.Database.Alert
       End With
 
       cmd.CommandType = CommandType.StoredProcedure
-      con.Open()
-      cmd.ExecuteNonQuery()
-      con.Close()
+      Try
+        con.Open()
+        cmd.ExecuteNonQuery()
+      Finally
+        con.Close()
+      End Try
     End Sub
 
     Public Overrides Sub MarkMobileAlertAsViewed(alertId As Integer)
@@ -1722,9 +1828,12 @@ Namespace Model.Providers.Database.Alert
       End With
 
       cmd.CommandType = CommandType.StoredProcedure
-      con.Open()
-      cmd.ExecuteNonQuery()
-      con.Close()
+      Try
+        con.Open()
+        cmd.ExecuteNonQuery()
+      Finally
+        con.Close()
+      End Try
     End Sub
 
     ''' <summary>
