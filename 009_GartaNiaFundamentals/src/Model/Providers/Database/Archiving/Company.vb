@@ -35,10 +35,15 @@ Namespace Model.Providers.Database.Archiving
             ' Allows 600 seconds, twenty times SqlCommand's default of 30, before a timeout
             ' exception is thrown.
             comm.CommandTimeout = 600
-            conn.Open()
+            Try
+                conn.Open()
 
-            ' The caller must close the returned reader. Doing so also closes the connection.
-            Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+                ' The caller must close the returned reader. Doing so also closes the connection.
+                Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Dispose()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
