@@ -132,14 +132,17 @@ Namespace Model.Providers.Database.Archiving
             DBcmd.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
 
             DBcmd.CommandType = CommandType.StoredProcedure
-            DBconn.Open()
-            DBcmd.ExecuteNonQuery()
-            DBconn.Close()
-            ' The procedure's integer return value is converted implicitly to Boolean. Zero gives
-            ' False and any other value gives True. Return values stay on the parameter after the
-            ' connection is closed, so reading it after Close works.
-            isValid = DBcmd.Parameters("@ReturnId").Value
-            DBconn.Dispose()
+            Try
+                DBconn.Open()
+                DBcmd.ExecuteNonQuery()
+                DBconn.Close()
+                ' The procedure's integer return value is converted implicitly to Boolean. Zero gives
+                ' False and any other value gives True. Return values stay on the parameter after the
+                ' connection is closed, so reading it after Close works.
+                isValid = DBcmd.Parameters("@ReturnId").Value
+            Finally
+                DBconn.Dispose()
+            End Try
 
             Return isValid
         End Function
@@ -205,7 +208,12 @@ Namespace Model.Providers.Database.Archiving
             DBconn.Open()
             ' With CloseConnection the connection stays open while the reader is in use and closes
             ' with it. The caller must close the reader, or the connection is held.
-            Return DBcmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return DBcmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                DBconn.Close()
+                Throw
+            End Try
         End Function
 
         Public Overrides Function LoadById(ByVal periodId As Integer) As GartaNia.Fundamentals.Model.Archiving.Period
@@ -259,7 +267,12 @@ Namespace Model.Providers.Database.Archiving
             DBcmd.Parameters.Add("@periodId", SqlDbType.Int).Value = periodId
             DBcmd.CommandType = CommandType.StoredProcedure
             DBconn.Open()
-            Return DBcmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return DBcmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                DBconn.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -312,7 +325,12 @@ Namespace Model.Providers.Database.Archiving
             DBcmd.Parameters.Add("@PeriodId", SqlDbType.Int).Value = periodId
             DBcmd.CommandType = CommandType.StoredProcedure
             DBconn.Open()
-            Return DBcmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return DBcmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                DBconn.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -367,7 +385,12 @@ Namespace Model.Providers.Database.Archiving
             DBcmd = New SqlCommand("Period_LoadAll", DBconn)
             DBcmd.CommandType = CommandType.StoredProcedure
             DBconn.Open()
-            Return DBcmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return DBcmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                DBconn.Close()
+                Throw
+            End Try
         End Function
 
         Public Overrides Sub SetApprovedState(ByVal periodId As Integer)
