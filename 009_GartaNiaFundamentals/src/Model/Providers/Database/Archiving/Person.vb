@@ -38,8 +38,14 @@ Namespace Model.Providers.Database.Archiving
             ' 10 * 60 = 600 seconds, well above the SqlCommand default of 30 seconds.
             command.CommandTimeout = 10 * 60
 
-            connection.Open()
-            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                connection.Open()
+                Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                command.Dispose()
+                connection.Dispose()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
