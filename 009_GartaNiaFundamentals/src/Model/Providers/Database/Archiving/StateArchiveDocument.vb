@@ -115,8 +115,14 @@ Namespace Model.Providers.Database.Archiving
             ' No CommandTimeout is set, so the SqlCommand default of 30 seconds applies, unlike
             ' the 600 seconds used for the contact batch.
             command.CommandType = CommandType.StoredProcedure
-            connection.Open()
-            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                connection.Open()
+                Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                command.Dispose()
+                connection.Dispose()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
