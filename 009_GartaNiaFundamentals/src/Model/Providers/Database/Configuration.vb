@@ -34,10 +34,13 @@ Public Class Configuration
       cmd.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
     End With
     cmd.CommandType = CommandType.StoredProcedure
-    cn.Open()
-    cmd.ExecuteNonQuery()
-    cn.Close()
-    cn.Dispose()
+    Try
+      cn.Open()
+      cmd.ExecuteNonQuery()
+    Finally
+      cn.Close()
+      cn.Dispose()
+    End Try
     Return CInt(cmd.Parameters("@ReturnId").Value)
   End Function
 
@@ -108,10 +111,15 @@ Public Class Configuration
   'Her oprettes datereaderen.
   Private Function ConfigurationLoadAll_DR() As SqlDataReader
     Dim cn As New SqlConnection(DatabaseProvider.ConnectionString)
-    Dim cmd As New SqlCommand("Configuration_LoadAll", cn)
+    Dim cmd As New SqlCommand(DatabaseProvider.SchemaName & "Configuration_LoadAll", cn)
     cmd.CommandType = CommandType.StoredProcedure
     cn.Open()
-    Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+    Try
+      Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+    Catch
+      cn.Close()
+      Throw
+    End Try
   End Function
 
 #Region " ConfigurationLoadAll "
@@ -161,7 +169,12 @@ Public Class Configuration
     cmd.Parameters.Add("@Type", SqlDbType.Int).Value = type
     cmd.CommandType = CommandType.StoredProcedure
     cn.Open()
-    Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+    Try
+      Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+    Catch
+      cn.Close()
+      Throw
+    End Try
   End Function
 
 #Region " ConfigurationLoadByType "
