@@ -39,9 +39,12 @@ Public Class Consultant
 
         ' The return value is already on the parameter when ExecuteNonQuery returns, so closing
         ' the connection before reading it is fine.
-        Conn.Open()
-        Cmd.ExecuteNonQuery()
-        Conn.Close()
+        Try
+            Conn.Open()
+            Cmd.ExecuteNonQuery()
+        Finally
+            Conn.Close()
+        End Try
 
         'handle return value
 
@@ -98,8 +101,13 @@ Public Class Consultant
 
         conn.Open()
         ' CloseConnection passes the connection to the reader. Closing the reader closes the
-        ' connection, so conn must not be closed here.
-        Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+        ' connection, so conn is closed here only when no reader is returned.
+        Try
+            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            conn.Close()
+            Throw
+        End Try
     End Function
 
     ''' <summary>
@@ -143,7 +151,12 @@ Public Class Consultant
         cmd.CommandType = CommandType.StoredProcedure
 
         conn.Open()
-        Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            conn.Close()
+            Throw
+        End Try
     End Function
 
     ''' <summary>
@@ -195,9 +208,12 @@ Public Class Consultant
         Cmd.Parameters.Add("@ConsultantId", SqlDbType.Int).Value = consultantId
         Cmd.CommandType = CommandType.StoredProcedure
 
-        Conn.Open()
-        Cmd.ExecuteNonQuery()
-        Conn.Close()
+        Try
+            Conn.Open()
+            Cmd.ExecuteNonQuery()
+        Finally
+            Conn.Close()
+        End Try
     End Sub
 
 
