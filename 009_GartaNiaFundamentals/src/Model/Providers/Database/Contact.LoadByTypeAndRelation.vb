@@ -101,7 +101,12 @@ Partial Public Class Contact
 
         ' CloseConnection ties the connection's lifetime to the reader. The caller must close the
         ' reader, as the Finally blocks do, or the connection stays open.
-        Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            c.Close()
+            Throw
+        End Try
 
     End Function
 
@@ -257,7 +262,12 @@ Partial Public Class Contact
 
         c.Open()
 
-        Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            c.Close()
+            Throw
+        End Try
 
     End Function
 
@@ -407,7 +417,12 @@ Partial Public Class Contact
 
         c.Open()
 
-        Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            c.Close()
+            Throw
+        End Try
 
     End Function
 
@@ -432,7 +447,12 @@ Partial Public Class Contact
 
         c.Open()
 
-        Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            c.Close()
+            Throw
+        End Try
 
     End Function
 
@@ -531,7 +551,12 @@ Partial Public Class Contact
 
         c.Open()
 
-        Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            c.Close()
+            Throw
+        End Try
 
     End Function
 
@@ -573,9 +598,10 @@ Partial Public Class Contact
             End While
 
         Catch ex As Exception
-            ' Any exception discards the rows read so far and returns an empty dictionary, so a
-            ' failed load looks the same to callers as a person with no companies.
+            ' Any exception discards the rows read so far and is passed on to the caller, so a
+            ' failed load is not taken for a person with no companies.
             data = New GartaNiaDictionary(Of Model.AddressBook.Contact, Model.AddressBook.ContactPosition)
+            Throw
         Finally
             If dr IsNot Nothing Then
                 dr.Close()
@@ -665,7 +691,12 @@ Partial Public Class Contact
 
         c.Open()
 
-        Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            c.Close()
+            Throw
+        End Try
 
     End Function
 
@@ -730,9 +761,10 @@ Partial Public Class Contact
             End While
 
         Catch ex As Exception
-            ' Any exception discards partial results and returns an empty dictionary, so callers
-            ' cannot tell a failure from a company with no related persons.
+            ' Any exception discards partial results and is passed on to the caller, so a failure
+            ' is not taken for a company with no related persons.
             data = New GartaNiaDictionary(Of Model.AddressBook.Contact, Model.AddressBook.ContactPosition)
+            Throw
         Finally
             If dr IsNot Nothing Then
                 dr.Close()
