@@ -165,14 +165,19 @@ Namespace Model.Providers.Database
             Dim ContactLoadPersonsByCompanyId_Command As New SqlCommand("Contact_LoadPersonsByCompanyId", ContactLoadPersonsByCompanyId_Connection)
 
             ContactLoadPersonsByCompanyId_Command.Parameters.Add("@companyId", SqlDbType.Int).Value = companyId
-            ContactLoadPersonsByCompanyId_Command.Parameters.Add("@userId", SqlDbType.Bit).Value = DatabaseProvider.UserId
+            ContactLoadPersonsByCompanyId_Command.Parameters.Add("@userId", SqlDbType.Int).Value = DatabaseProvider.UserId
 
             ContactLoadPersonsByCompanyId_Command.CommandType = Data.CommandType.StoredProcedure
 
             ContactLoadPersonsByCompanyId_Connection.Open()
-            ' The caller must close the returned reader; that is the only thing that closes this
-            ' connection.
-            Return ContactLoadPersonsByCompanyId_Command.ExecuteReader(Data.CommandBehavior.CloseConnection)
+            ' The caller must close the returned reader; once the reader is returned, that is the
+            ' only thing that closes this connection.
+            Try
+                Return ContactLoadPersonsByCompanyId_Command.ExecuteReader(Data.CommandBehavior.CloseConnection)
+            Catch
+                ContactLoadPersonsByCompanyId_Connection.Dispose()
+                Throw
+            End Try
         End Function
 
 #End Region
@@ -213,7 +218,7 @@ Namespace Model.Providers.Database
                 ' SearchPhonetic is Shared. Setting it here changes the phonetic flag for every
                 ' SearchFilter, not only this one, and it has to be set before ToString builds the
                 ' filter text.
-                Fundamentals.Model.SearchFilter.SearchFilter.SearchPhonetic = searchPreferences.Phonetic
+                Fundamentals.Model.SearchFilter.SearchFilter.SearchPhonetic = If(searchPreferences Is Nothing, True, searchPreferences.Phonetic)
                 searchSystemQuery2 = searchFilter.ToString
             End If
 
@@ -563,9 +568,9 @@ Namespace Model.Providers.Database
                         ' term is joined with AND.
                         needAnd = True
                     Loop
-                End If
 
-                sb.Append(")")
+                    sb.Append(")")
+                End If
             End If
 
             If Not tableId = Fundamentals.Enums.TableId.AB_System_Contact Then
