@@ -405,11 +405,16 @@ Namespace Model.Providers.Database
                     End If
                 Catch ex As Exception
                 End Try
-                LoadFilteredConnection.Open()
-                ' With CloseConnection, closing or disposing the returned reader also closes
-                ' LoadFilteredConnection, so the caller owns the reader and must close it to
-                ' release the connection.
-                ContactLoadFiltered_DR = LoadFilteredCommand.ExecuteReader(Global.System.Data.CommandBehavior.CloseConnection)
+                Try
+                    LoadFilteredConnection.Open()
+                    ' With CloseConnection, closing or disposing the returned reader also closes
+                    ' LoadFilteredConnection, so the caller owns the reader and must close it to
+                    ' release the connection.
+                    ContactLoadFiltered_DR = LoadFilteredCommand.ExecuteReader(Global.System.Data.CommandBehavior.CloseConnection)
+                Catch
+                    LoadFilteredConnection.Close()
+                    Throw
+                End Try
             Else
                 spName = "Contact_LoadFilteredLetter"
                 Dim LoadFilteredLetterConnection As New SqlConnection(DatabaseProvider.ConnectionString)
@@ -432,10 +437,15 @@ Namespace Model.Providers.Database
                     End If
                 Catch ex As Exception
                 End Try
-                LoadFilteredLetterConnection.Open()
-                ' Same ownership rule as the other branch: the caller must close the reader to
-                ' free LoadFilteredLetterConnection.
-                ContactLoadFiltered_DR = LoadFilteredLetterCommand.ExecuteReader(Global.System.Data.CommandBehavior.CloseConnection)
+                Try
+                    LoadFilteredLetterConnection.Open()
+                    ' Same ownership rule as the other branch: the caller must close the reader to
+                    ' free LoadFilteredLetterConnection.
+                    ContactLoadFiltered_DR = LoadFilteredLetterCommand.ExecuteReader(Global.System.Data.CommandBehavior.CloseConnection)
+                Catch
+                    LoadFilteredLetterConnection.Close()
+                    Throw
+                End Try
 
             End If
 
