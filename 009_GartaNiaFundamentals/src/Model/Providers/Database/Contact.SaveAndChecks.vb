@@ -305,9 +305,12 @@ Namespace Model.Providers.Database
             cmd.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
             cmd.CommandType = CommandType.StoredProcedure
 
-            con.Open()
-            cmd.ExecuteNonQuery()
-            con.Close()
+            Try
+                con.Open()
+                cmd.ExecuteNonQuery()
+            Finally
+                con.Close()
+            End Try
 
             Dim checkNameResult As Boolean = CBool(cmd.Parameters("@ReturnId").Value)
             con.Dispose()
@@ -356,9 +359,12 @@ Namespace Model.Providers.Database
             cmd.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
             cmd.CommandType = CommandType.StoredProcedure
 
-            con.Open()
-            cmd.ExecuteNonQuery()
-            con.Close()
+            Try
+                con.Open()
+                cmd.ExecuteNonQuery()
+            Finally
+                con.Close()
+            End Try
 
             Dim checkAccountResult As Boolean = CBool(cmd.Parameters("@ReturnId").Value)
             con.Dispose()
@@ -384,9 +390,12 @@ Namespace Model.Providers.Database
             cmd.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
             cmd.CommandType = CommandType.StoredProcedure
 
-            con.Open()
-            cmd.ExecuteNonQuery()
-            con.Close()
+            Try
+                con.Open()
+                cmd.ExecuteNonQuery()
+            Finally
+                con.Close()
+            End Try
 
             Dim checkCVRResult As Boolean = CBool(cmd.Parameters("@ReturnId").Value)
             con.Dispose()
@@ -411,9 +420,12 @@ Namespace Model.Providers.Database
             cmd.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
             cmd.CommandType = CommandType.StoredProcedure
 
-            con.Open()
-            cmd.ExecuteNonQuery()
-            con.Close()
+            Try
+                con.Open()
+                cmd.ExecuteNonQuery()
+            Finally
+                con.Close()
+            End Try
 
             Dim checkPNumberResult As Boolean = CBool(cmd.Parameters("@ReturnId").Value)
             con.Dispose()
@@ -441,10 +453,13 @@ Namespace Model.Providers.Database
             cmd.Parameters.Add("@Override", SqlDbType.Bit).Value = override
             cmd.CommandType = CommandType.StoredProcedure
 
-            con.Open()
-            cmd.ExecuteNonQuery()
-            con.Close()
-            con.Dispose()
+            Try
+                con.Open()
+                cmd.ExecuteNonQuery()
+            Finally
+                con.Close()
+                con.Dispose()
+            End Try
         End Sub
 
         ''' <summary>
@@ -462,10 +477,13 @@ Namespace Model.Providers.Database
             cmd.Parameters.Add("@PersonId", SqlDbType.Int).Value = personId
             cmd.CommandType = CommandType.StoredProcedure
 
-            con.Open()
-            cmd.ExecuteNonQuery()
-            con.Close()
-            con.Dispose()
+            Try
+                con.Open()
+                cmd.ExecuteNonQuery()
+            Finally
+                con.Close()
+                con.Dispose()
+            End Try
 
             ' The log entry is written after the procedure succeeds, under the person id with
             ' TableId.Companies. DisablePrimaryPerson writes no log entry.
@@ -487,10 +505,13 @@ Namespace Model.Providers.Database
             cmd.Parameters.Add("@PersonId", SqlDbType.Int).Value = personId
             cmd.CommandType = CommandType.StoredProcedure
 
-            con.Open()
-            cmd.ExecuteNonQuery()
-            con.Close()
-            con.Dispose()
+            Try
+                con.Open()
+                cmd.ExecuteNonQuery()
+            Finally
+                con.Close()
+                con.Dispose()
+            End Try
         End Sub
 
         ''' <summary>
@@ -508,30 +529,36 @@ Namespace Model.Providers.Database
             cmd.Parameters.Add("@CanViewDisabledContacts", SqlDbType.Bit).Value = canViewDisabledContacts
             cmd.CommandType = CommandType.StoredProcedure
 
-            con.Open()
-            ' CloseConnection ties the connection to the reader, so dr.Close also closes the
-            ' connection.
-            Dim dr As SqlDataReader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
-            ' chars stays Nothing when there are no rows or when every row is empty, so callers
-            ' get Nothing, not an empty array.
-            Dim chars As Char() = Nothing
+            Dim dr As SqlDataReader = Nothing
+            Try
+                con.Open()
+                ' CloseConnection ties the connection to the reader, so dr.Close also closes the
+                ' connection.
+                dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+                ' chars stays Nothing when there are no rows or when every row is empty, so callers
+                ' get Nothing, not an empty array.
+                Dim chars As Char() = Nothing
 
-            While dr.Read()
-                ' Empty and DBNull values are skipped, since DBNull.ToString() is "".
-                If dr(0).ToString.Length > 0 Then
-                    If chars IsNot Nothing Then
-                        ' The array grows by one element per row. Only the first character of the
-                        ' first column is kept, so "Ab" contributes 'A'.
-                        Array.Resize(chars, chars.Length + 1)
-                    Else
-                        Array.Resize(chars, 1)
+                While dr.Read()
+                    ' Empty and DBNull values are skipped, since DBNull.ToString() is "".
+                    If dr(0).ToString.Length > 0 Then
+                        If chars IsNot Nothing Then
+                            ' The array grows by one element per row. Only the first character of the
+                            ' first column is kept, so "Ab" contributes 'A'.
+                            Array.Resize(chars, chars.Length + 1)
+                        Else
+                            Array.Resize(chars, 1)
+                        End If
+                        chars(chars.Length - 1) = (dr(0).ToString(0))
                     End If
-                    chars(chars.Length - 1) = (dr(0).ToString(0))
-                End If
-            End While
-            dr.Close()
+                End While
+                dr.Close()
 
-            Return chars
+                Return chars
+            Finally
+                If dr IsNot Nothing Then dr.Close()
+                con.Close()
+            End Try
         End Function
 
         ''' <summary>
@@ -550,12 +577,15 @@ Namespace Model.Providers.Database
             cmd.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
             cmd.CommandType = CommandType.StoredProcedure
 
-            con.Open()
-            ' The scalar result is discarded; the count is read from the RETURN value.
-            cmd.ExecuteScalar()
+            Try
+                con.Open()
+                ' The scalar result is discarded; the count is read from the RETURN value.
+                cmd.ExecuteScalar()
+            Finally
+                con.Close()
+            End Try
 
             Dim partsCountByContactTypeId As Integer = CInt(cmd.Parameters("@ReturnId").Value)
-            con.Close()
 
             Return partsCountByContactTypeId
 
@@ -700,8 +730,13 @@ Namespace Model.Providers.Database
 
             con.Open()
 
-            ' The connection is closed only when the caller closes the returned reader.
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            ' Once the reader is returned, the connection is closed only when the caller closes it.
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                con.Close()
+                Throw
+            End Try
 
         End Function
 
