@@ -21,7 +21,7 @@ Namespace Model.Providers.Database
                 While dr.Read
                     Dim contactType = CType(dr.TableId, TableId)
 
-                    Dim item As Model.AddressBook.Contact
+                    Dim item As Model.AddressBook.Contact = Nothing
                     Select Case contactType
                         Case Is = TableId.Person
                             item = New Model.AddressBook.Person(DatabaseProvider)
@@ -148,7 +148,12 @@ Namespace Model.Providers.Database
             command.Parameters.Add("@contactIdsString", SqlDbType.NVarChar).Value = contactIdsString
             command.Parameters.Add("@userId", SqlDbType.Int).Value = DatabaseProvider.UserId
             connection.Open()
-            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connection.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -163,7 +168,7 @@ Namespace Model.Providers.Database
                 dr = New Contact_LoadReferenced(Contact_LoadReferenced_DR(contactId))
                 While dr.Read
                     Dim contactType = CType(dr.TableId, TableId)
-                    Dim item As Model.AddressBook.Contact
+                    Dim item As Model.AddressBook.Contact = Nothing
                     Select Case contactType
                         Case Is = TableId.Person
                             item = New Model.AddressBook.Person(DatabaseProvider)
@@ -221,7 +226,12 @@ Namespace Model.Providers.Database
             }
             command.Parameters.Add("@contactId", SqlDbType.Int).Value = contactId
             connection.Open()
-            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connection.Close()
+                Throw
+            End Try
         End Function
 
         Public Overrides Sub AttachPerson(personId As Integer, companyId As Integer, contactPositionId As Integer, isPrimary As Boolean)
@@ -234,10 +244,13 @@ Namespace Model.Providers.Database
             command.Parameters.Add("@IsPrimary", SqlDbType.Bit).Value = isPrimary
             command.Parameters.Add("@ContactPositionId", SqlDbType.Int).Value = contactPositionId
             command.Parameters.Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.CurrentUser.UserId
-            connection.Open()
-            Call command.ExecuteNonQuery()
-            connection.Close()
-            connection.Dispose()
+            Try
+                connection.Open()
+                Call command.ExecuteNonQuery()
+            Finally
+                connection.Close()
+                connection.Dispose()
+            End Try
         End Sub
 
         Public Overrides Sub AttachCompany(personId As Integer, companyId As Integer, contactPositionId As Integer, isPrimary As Boolean, Optional logEntryId As Integer = 0, Optional ByRef logEntryDataId As Integer = 0)
@@ -274,10 +287,13 @@ Namespace Model.Providers.Database
             command.Parameters.Add("@PersonId", SqlDbType.Int).Value = personId
             command.Parameters.Add("@CompanyId", SqlDbType.Int).Value = companyId
             command.Parameters.Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.CurrentUser.UserId
-            connection.Open()
-            Call command.ExecuteNonQuery()
-            connection.Close()
-            connection.Dispose()
+            Try
+                connection.Open()
+                Call command.ExecuteNonQuery()
+            Finally
+                connection.Close()
+                connection.Dispose()
+            End Try
         End Sub
 
         ''' <summary>
@@ -440,7 +456,12 @@ Namespace Model.Providers.Database
             command.Parameters.Add("@cvr", SqlDbType.NVarChar, 20).Value = CVR
             command.Parameters.Add("@additionalVendorContactId", SqlDbType.Int).Value = additionalVendorContactId
             connection.Open()
-            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connection.Close()
+                Throw
+            End Try
         End Function
 
     End Class
