@@ -21,6 +21,7 @@ Namespace Model.Providers.Database
             Try
                 dr = New Contact_LoadChildContactsByParentIds(Me.Contact_LoadChildContactsByParentIds_DR(parentContactIds))
                 While dr.Read()
+                    loadedContact = Nothing
                     Dim contactTableId As Fundamentals.Enums.TableId = CType(dr.TableId, TableId)
                     Select Case contactTableId
                         Case TableId.Person
@@ -123,7 +124,12 @@ Namespace Model.Providers.Database
 
 
             connection.Open()
-            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connection.Close()
+                Throw
+            End Try
         End Function
 
         Public Overrides Function LoadAllVendors() As GartaNiaObjectList(Of Model.AddressBook.Contact)
@@ -177,7 +183,12 @@ Namespace Model.Providers.Database
             command.CommandType = CommandType.StoredProcedure
 
             connection.Open()
-            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connection.Close()
+                Throw
+            End Try
         End Function
 
         Public Overrides Function LoadShortcutsByContactTypeId(ByVal contactTypeId As Integer) As GartaNiaObjectList(Of Model.AddressBook.Contact)
@@ -187,6 +198,7 @@ Namespace Model.Providers.Database
             Try
                 dr = New Contact_LoadShortcutsByContactTypeId(Me.Contact_LoadShortcutsByContactTypeId_DR(contactTypeId))
                 While dr.Read()
+                    shortcut = Nothing
                     ' Only the Company and Person table ids create an object. The shortcut fill
                     ' then sets CVR only when the object is a Company.
                     If dr.TableId = TableId.Company Then
@@ -239,7 +251,12 @@ Namespace Model.Providers.Database
             command.CommandType = CommandType.StoredProcedure
 
             connection.Open()
-            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connection.Close()
+                Throw
+            End Try
         End Function
 
         Public Overrides Function LoadShortcutsByContactId(ByVal contactId As Integer, Optional ByVal checkForPermissions As Boolean = False) As GartaNiaObjectList(Of Model.AddressBook.Contact)
@@ -249,6 +266,7 @@ Namespace Model.Providers.Database
             Try
                 dr = New Contact_LoadShortcutsByContactId(Me.Contact_LoadShortcutsByContactId_DR(contactId, checkForPermissions))
                 While dr.Read()
+                    shortcut = Nothing
                     If dr.TableId = TableId.Company Then
                         shortcut = New Model.AddressBook.Company(Me.DatabaseProvider)
                     ElseIf dr.TableId = TableId.Person Then
@@ -303,7 +321,12 @@ Namespace Model.Providers.Database
             command.CommandType = CommandType.StoredProcedure
 
             connection.Open()
-            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connection.Close()
+                Throw
+            End Try
         End Function
 
 #End Region
@@ -362,7 +385,12 @@ Namespace Model.Providers.Database
             cmd.CommandType = CommandType.StoredProcedure
 
             connection.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connection.Close()
+                Throw
+            End Try
 
         End Function
         Public Overrides Function CheckCpr(ByVal contactId As Integer, ByVal cpr As String) As Boolean
@@ -378,9 +406,12 @@ Namespace Model.Providers.Database
             End With
             cmd.CommandType = CommandType.StoredProcedure
 
-            conn.Open()
-            cmd.ExecuteNonQuery()
-            conn.Close()
+            Try
+                conn.Open()
+                cmd.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
 
             ' The conversion to Boolean maps 0 to False and any other return value to True. The
             ' value is read after Close because output and return parameters are already set once
@@ -412,6 +443,8 @@ Namespace Model.Providers.Database
                             loadedContact = New Model.AddressBook.Person(Me.DatabaseProvider)
                         Case TableId.Company
                             loadedContact = New Model.AddressBook.Company(Me.DatabaseProvider)
+                        Case Else
+                            Continue While
                     End Select
 
                     Me.FillProperties(loadedContact, dr)
@@ -502,7 +535,12 @@ Namespace Model.Providers.Database
             command.CommandType = CommandType.StoredProcedure
 
             connection.Open()
-            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connection.Close()
+                Throw
+            End Try
         End Function
 
         Private Function ContactLoadByCprCvr_DR(ByVal cpr As String, ByVal cvr As String, ByVal contactListId As Integer) As SqlDataReader
@@ -514,7 +552,12 @@ Namespace Model.Providers.Database
             command.CommandType = CommandType.StoredProcedure
 
             connection.Open()
-            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connection.Close()
+                Throw
+            End Try
         End Function
 
 #End Region
@@ -626,7 +669,12 @@ Namespace Model.Providers.Database
             command.CommandType = CommandType.StoredProcedure
 
             connection.Open()
-            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connection.Close()
+                Throw
+            End Try
         End Function
 
 
@@ -642,9 +690,13 @@ Namespace Model.Providers.Database
             command.CommandType = CommandType.StoredProcedure
 
             connection.Open()
-            ' The reader is closed straight away. Because of CloseConnection, that Close is what
-            ' releases the connection opened above.
-            command.ExecuteReader(CommandBehavior.CloseConnection).Close()
+            ' The reader is closed straight away. Because of CloseConnection, that Close releases
+            ' the connection opened above, and Finally closes it when ExecuteReader throws.
+            Try
+                command.ExecuteReader(CommandBehavior.CloseConnection).Close()
+            Finally
+                connection.Close()
+            End Try
         End Sub
 
     End Class
