@@ -25,6 +25,7 @@ Namespace Model.Providers.Database
 			Try
 				dr = New Contact_LoadRecentUsedContacts(Me.Contact_LoadRecentUsedContacts_DR)
 				While dr.Read
+					contact = Nothing
 					Select Case CType(dr.TableId, TableId)
 						Case TableId.PersonTable
 							contact = New Model.AddressBook.Person(Me.DatabaseProvider)
@@ -146,7 +147,12 @@ Namespace Model.Providers.Database
 			connection.Open()
 			' CloseConnection ties the connection to the reader. The caller must close the reader,
 			' as the Finally blocks do, or the connection stays open.
-			Return command.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return command.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				connection.Close()
+				Throw
+			End Try
 		End Function
 
 		''' <summary>
@@ -303,7 +309,12 @@ Namespace Model.Providers.Database
 			command.CommandType = CommandType.StoredProcedure
 
 			connection.Open()
-			Return command.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return command.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				connection.Close()
+				Throw
+			End Try
 		End Function
 
 
@@ -327,7 +338,12 @@ Namespace Model.Providers.Database
 			' because synchronization batches can run long.
 			command.CommandTimeout = 10 * 60
 			connection.Open()
-			Return command.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return command.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				connection.Close()
+				Throw
+			End Try
 		End Function
 
 		''' <summary>
@@ -499,7 +515,12 @@ Namespace Model.Providers.Database
 			command.CommandType = CommandType.StoredProcedure
 
 			connection.Open()
-			Return command.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return command.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				connection.Close()
+				Throw
+			End Try
 		End Function
 #End Region
 
@@ -563,7 +584,7 @@ Namespace Model.Providers.Database
 				If searchFilter Is Nothing Then
 					debugInfo.AppendLine("searchFilter is null")
 				Else
-					debugInfo.AppendLine("searchFilter:" & searchPreferences.ToXmlString)
+					debugInfo.AppendLine("searchFilter:" & searchFilter.ToXmlString)
 				End If
 
 				debugInfo.AppendLine(String.Format("tableId: {0} ({1})", tableId.ToString(), CType(tableId, Integer).ToString()))
