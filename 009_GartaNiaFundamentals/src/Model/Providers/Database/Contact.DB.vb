@@ -237,7 +237,12 @@ Namespace Model.Providers.Database
             Dim dr As SqlDataReader
             ' CloseConnection ties the connection to the reader. The caller owns the returned
             ' reader, and closing it is what closes the connection.
-            dr = command.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                dr = command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connection.Dispose()
+                Throw
+            End Try
 
             ContactSearch_DR = dr
 
@@ -291,7 +296,7 @@ Namespace Model.Providers.Database
                 dr = New ContactLoadChildrenForExplorer(ContactLoadChildrenForExplorer_DR(contactId, explorerViewType))
                 While dr.Read()
 
-                    Dim concreteObject As GartaNia.Fundamentals.Model.AddressBook.Contact
+                    Dim concreteObject As GartaNia.Fundamentals.Model.AddressBook.Contact = Nothing
 
                     Select Case CType(dr.TableId, Enums.TableId)
 
@@ -360,7 +365,12 @@ Namespace Model.Providers.Database
             connection.Open()
 
             Dim dr As SqlDataReader
-            dr = command.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                dr = command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connection.Dispose()
+                Throw
+            End Try
 
             ContactLoadChildrenForExplorer_DR = dr
 
@@ -544,7 +554,7 @@ Namespace Model.Providers.Database
                             End Select
                     End Select
 
-                    Dim concreteObject As GartaNia.Fundamentals.Model.AddressBook.Contact
+                    Dim concreteObject As GartaNia.Fundamentals.Model.AddressBook.Contact = Nothing
 
                     Select Case CType(dr.TableId, Enums.TableId)
 
