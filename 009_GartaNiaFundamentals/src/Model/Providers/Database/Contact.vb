@@ -203,7 +203,13 @@ Namespace Model.Providers.Database
             command.Parameters.Add("@RemoveGarbageSorting", SqlDbType.Bit).Value = GetRemoveGarbageSorting()
             command.CommandType = CommandType.StoredProcedure
             connection.Open()
-            Dim dr = command.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim dr As SqlDataReader
+            Try
+                dr = command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connection.Dispose()
+                Throw
+            End Try
             Return dr
         End Function
 #End Region
@@ -311,7 +317,13 @@ Namespace Model.Providers.Database
             command.Parameters.Add("@account", SqlDbType.NVarChar, 255).Value = account
             command.CommandType = CommandType.StoredProcedure
             connection.Open()
-            Dim dr = command.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim dr As SqlDataReader
+            Try
+                dr = command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connection.Dispose()
+                Throw
+            End Try
             Return dr
         End Function
 #End Region
@@ -493,7 +505,13 @@ Namespace Model.Providers.Database
             command.Parameters.Add("@userId", SqlDbType.Int).Value = DatabaseProvider.UserId
             command.CommandType = CommandType.StoredProcedure
             connection.Open()
-            Dim dr = command.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim dr As SqlDataReader
+            Try
+                dr = command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connection.Dispose()
+                Throw
+            End Try
             Return dr
         End Function
 #End Region
