@@ -41,8 +41,11 @@ Namespace Model.Providers.Database
 
             command.CommandType = CommandType.StoredProcedure
             connection.Open()
-            command.ExecuteNonQuery()
-            connection.Close()
+            Try
+                command.ExecuteNonQuery()
+            Finally
+                connection.Close()
+            End Try
 
             ' The RETURN status is set once ExecuteNonQuery has finished, so reading it after
             ' Close still works. A nonzero status gives True and 0 gives False.
@@ -196,7 +199,12 @@ Namespace Model.Providers.Database
             Dim comm As SqlCommand = New SqlCommand("ContactExclusion_LoadAll", conn)
             comm.CommandType = CommandType.StoredProcedure
             conn.Open()
-            Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
         End Function ' ContactExclusionLoadAll_DR
 
 #End Region
@@ -237,7 +245,12 @@ Namespace Model.Providers.Database
             comm.Parameters.Add(New SqlParameter("@ContactExclusionId", SqlDbType.Int)).Value = ContactExclusionId
             comm.CommandType = CommandType.StoredProcedure
             conn.Open()
-            Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
         End Function ' ContactExclusionLoadById_DR
 
 #End Region
