@@ -48,14 +48,19 @@ Namespace Model.Providers.Database
 
         ''' <summary>
         ''' The caller owns the returned reader. Because of CommandBehavior.CloseConnection, closing
-        ''' that reader is the only step here that closes the connection.
+        ''' that reader is what closes the connection once the reader has been returned.
         ''' </summary>
         Private Function ContactPositionLoadAll_DR() As SqlDataReader
             Dim conn As SqlConnection = New SqlConnection(DatabaseProvider.ConnectionString)
             Dim comm As SqlCommand = New SqlCommand("ContactPosition_LoadAll", conn)
             comm.CommandType = CommandType.StoredProcedure
             conn.Open()
-            Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
         End Function  ' ContactPositionLoadAll_DR
 
         ''' <summary>
@@ -142,7 +147,12 @@ Namespace Model.Providers.Database
             comm.Parameters.Add(New SqlParameter("@ContactPositionId", SqlDbType.Int)).Value = contactPositionId
             comm.CommandType = CommandType.StoredProcedure
             conn.Open()
-            Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
         End Function  ' ContactPositionLoadById_DR
 
         ''' <summary>
@@ -236,9 +246,12 @@ Namespace Model.Providers.Database
             Dim comm As SqlCommand = New SqlCommand("ContactPosition_Delete", conn)
             comm.Parameters.Add(New SqlParameter("ContactPositionId", SqlDbType.Int)).Value = contactPositionId
             comm.CommandType = CommandType.StoredProcedure
-            conn.Open()
-            comm.ExecuteNonQuery()
-            conn.Close()
+            Try
+                conn.Open()
+                comm.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
         End Sub
 
         Public Overrides Function CheckName(ByVal contactPositionId As Integer, ByVal position As String) As Boolean
