@@ -197,7 +197,12 @@ Namespace Model.Providers.Database
 
       ' With CloseConnection, closing the reader closes the connection. Nothing else in this
       ' method keeps a reference to the connection.
-      Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        sqlConnection.Close()
+        Throw
+      End Try
     End Function
 
     Private Sub FillProperties(ByVal ObjectData As Model.AddressBook.ContactType, ByVal dr As ContactTypeLoadAll)
@@ -369,7 +374,12 @@ Namespace Model.Providers.Database
       sqlCommand.CommandType = CommandType.StoredProcedure
       sqlConnection.Open()
 
-      Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        sqlConnection.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
@@ -508,7 +518,12 @@ Namespace Model.Providers.Database
       sqlCommand.CommandType = CommandType.StoredProcedure
       sqlConnection.Open()
 
-      Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        sqlConnection.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
@@ -677,7 +692,12 @@ Namespace Model.Providers.Database
       sqlCommand.CommandType = CommandType.StoredProcedure
       sqlConnection.Open()
 
-      Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        sqlConnection.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
@@ -857,10 +877,13 @@ Namespace Model.Providers.Database
       End With
       sqlCommand.CommandType = CommandType.StoredProcedure
       sqlConnection.Open()
-      ' ExecuteNonQuery raises SqlException for errors the procedure raises, so a refused delete
-      ' surfaces as an exception to the caller.
-      sqlCommand.ExecuteNonQuery()
-      sqlConnection.Close()
+      Try
+        ' ExecuteNonQuery raises SqlException for errors the procedure raises, so a refused delete
+        ' surfaces as an exception to the caller.
+        sqlCommand.ExecuteNonQuery()
+      Finally
+        sqlConnection.Close()
+      End Try
     End Sub
 
 #End Region
@@ -1020,7 +1043,12 @@ Namespace Model.Providers.Database
       sqlCommand.CommandType = CommandType.StoredProcedure
       sqlConnection.Open()
 
-      Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        sqlConnection.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
@@ -1042,6 +1070,7 @@ Namespace Model.Providers.Database
       ObjectData.PrimaryPersonIconId = dr.PrimaryPersonIconId
       ObjectData.PersonIconId = dr.PersonIconId
       ObjectData.HasPermission = dr.HasPermission
+      ObjectData.ColumnViewId = dr.ColumnViewId
     End Sub
 
 #End Region
@@ -1201,7 +1230,12 @@ Namespace Model.Providers.Database
       sqlCommand.CommandType = CommandType.StoredProcedure
       sqlConnection.Open()
 
-      Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        sqlConnection.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
