@@ -225,7 +225,12 @@ Namespace Model.Providers.Database.ConversationV2
             oCmd.CommandType = CommandType.StoredProcedure
             oConn.Open()
 
-            LoadConversationListForObject_DR = oCmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                LoadConversationListForObject_DR = oCmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                oConn.Close()
+                Throw
+            End Try
         End Function
         ''' <summary>
         ''' Copies one row into objectData and resolves user ids to display names. A failing lookup
