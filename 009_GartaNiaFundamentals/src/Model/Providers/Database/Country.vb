@@ -175,7 +175,13 @@ Namespace Model.Providers.Database
 
             cn.Open()
             ' The connection stays open after return and lives as long as the reader does.
-            dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                cn.Dispose()
+                Throw
+            End Try
 
             Return dr
         End Function
@@ -270,7 +276,13 @@ Namespace Model.Providers.Database
             cm.CommandType = CommandType.StoredProcedure
 
             cn.Open()
-            dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                cn.Dispose()
+                Throw
+            End Try
 
             Return dr
         End Function
