@@ -125,7 +125,12 @@ Namespace Model.Providers.Database
             cm.CommandType = CommandType.StoredProcedure
 
             cn.Open()
-            dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                dr = cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Dispose()
+                Throw
+            End Try
 
             Return dr
         End Function
