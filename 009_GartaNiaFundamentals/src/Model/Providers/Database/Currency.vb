@@ -86,7 +86,12 @@ Namespace Model.Providers.Database
             oCmd.CommandType = CommandType.StoredProcedure
             oConn.Open()
 
-            CurrencyLoadAll_DR = oCmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                CurrencyLoadAll_DR = oCmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                oConn.Close()
+                Throw
+            End Try
         End Function
 
         Public Overrides Function LoadAll() As GartaNiaObjectList(Of Model.Currency.Currency)
@@ -127,12 +132,12 @@ Namespace Model.Providers.Database
 
             Dim currencyReader As CurrencyLoadAll
 
-            oConn.Open()
-
-            ' Reuses the CurrencyLoadAll wrapper, so Currency_LoadById must return the same nine
-            ' columns as Currency_LoadAll.
-            currencyReader = New CurrencyLoadAll(oCmd.ExecuteReader(CommandBehavior.CloseConnection))
             Try
+                oConn.Open()
+
+                ' Reuses the CurrencyLoadAll wrapper, so Currency_LoadById must return the same nine
+                ' columns as Currency_LoadAll.
+                currencyReader = New CurrencyLoadAll(oCmd.ExecuteReader(CommandBehavior.CloseConnection))
                 If currencyReader.Read Then
                     ret = New Model.Currency.Currency(DatabaseProvider)
                     FillProperties(ret, currencyReader)
@@ -141,6 +146,7 @@ Namespace Model.Providers.Database
                 If Not currencyReader Is Nothing Then
                     currencyReader.Close()
                 End If
+                oConn.Close()
             End Try
 
             Return ret
