@@ -135,7 +135,12 @@ Namespace Model.Providers.Database
       command.CommandType = CommandType.StoredProcedure
 
       connection.Open()
-      Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        connection.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
@@ -173,7 +178,12 @@ Namespace Model.Providers.Database
       command.CommandType = CommandType.StoredProcedure
 
       connection.Open()
-      Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        connection.Close()
+        Throw
+      End Try
     End Function
 
     Public Overrides Function LoadByDate(effectiveDate As DateTime) As GartaNiaObjectList(Of Model.Currency.CurrencyRate)
@@ -222,7 +232,12 @@ Namespace Model.Providers.Database
       command.CommandType = CommandType.StoredProcedure
 
       connection.Open()
-      Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        connection.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
@@ -258,7 +273,12 @@ Namespace Model.Providers.Database
       command.CommandType = CommandType.StoredProcedure
 
       connection.Open()
-      Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        connection.Close()
+        Throw
+      End Try
     End Function
 
     Public Overrides Function LoadByCurrencyId(currencyId As Integer, recordCount As Integer) As GartaNiaObjectList(Of Model.Currency.CurrencyRate)
