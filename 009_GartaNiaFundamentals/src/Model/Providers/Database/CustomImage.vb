@@ -30,8 +30,11 @@ Namespace Model.Providers.Database
       command.CommandType = CommandType.StoredProcedure
 
       connection.Open()
-      command.ExecuteNonQuery()
-      connection.Close()
+      Try
+        command.ExecuteNonQuery()
+      Finally
+        connection.Close()
+      End Try
 
     End Sub
 #End Region
@@ -59,8 +62,11 @@ Namespace Model.Providers.Database
 
 
       connection.Open()
-      command.ExecuteNonQuery()
-      connection.Close()
+      Try
+        command.ExecuteNonQuery()
+      Finally
+        connection.Close()
+      End Try
 
       ' Writes the returned id back onto the passed model as well as returning it, so a newly
       ' saved image carries its id afterwards.
@@ -144,7 +150,12 @@ Namespace Model.Providers.Database
       command.CommandType = CommandType.StoredProcedure
 
       connection.Open()
-      Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        connection.Close()
+        Throw
+      End Try
     End Function
 
 
