@@ -141,14 +141,17 @@ Namespace Model.Providers.Database
       cm.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
 
       cm.CommandType = CommandType.StoredProcedure
-      cn.Open()
-      cm.ExecuteNonQuery()
-      ' The return value is filled in once ExecuteNonQuery completes, so it is still readable
-      ' after Close.
-      cn.Close()
+      Try
+        cn.Open()
+        cm.ExecuteNonQuery()
+        ' The return value is filled in once ExecuteNonQuery completes, so it is still readable
+        ' after Close.
+        cn.Close()
 
-      Result = CBool(cm.Parameters.Item("@ReturnId").Value)
-      cn.Dispose()
+        Result = CBool(cm.Parameters.Item("@ReturnId").Value)
+      Finally
+        cn.Dispose()
+      End Try
       Return Result
     End Function
 
@@ -272,7 +275,12 @@ Namespace Model.Providers.Database
       cm.Parameters.Add("@LoadOnlyEnabledItems", SqlDbType.Bit).Value = loadOnlyEnabledItems
       cm.CommandType = CommandType.StoredProcedure
       cn.Open()
-      Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        cn.Close()
+        Throw
+      End Try
     End Function
 
     Private Function CustomTimePeriodLoadByName_DR(name As String) As Microsoft.Data.SqlClient.SqlDataReader
@@ -281,7 +289,12 @@ Namespace Model.Providers.Database
       cm.Parameters.Add("@Name", SqlDbType.NVarChar, 100).Value = name
       cm.CommandType = CommandType.StoredProcedure
       cn.Open()
-      Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        cn.Close()
+        Throw
+      End Try
     End Function
 
     Private Function CustomTimePeriodLoadById_DR(id As Integer) As Microsoft.Data.SqlClient.SqlDataReader
@@ -290,7 +303,12 @@ Namespace Model.Providers.Database
       cm.Parameters.Add("@id", SqlDbType.Int).Value = id
       cm.CommandType = CommandType.StoredProcedure
       cn.Open()
-      Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        cn.Close()
+        Throw
+      End Try
     End Function
 
     Private Sub FillProperties(objectData As Model.CustomTimePeriod, dr As CustomTimePeriodLoadAll)
