@@ -406,7 +406,12 @@ Namespace Model.Providers.Database
             Dim CM As New SqlCommand("CustomerUpgrade_LoadAll", CN)
             CM.CommandType = CommandType.StoredProcedure
             CN.Open()
-            Return CM.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return CM.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                CN.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -707,7 +712,12 @@ Namespace Model.Providers.Database
             CM.Parameters.Add("@CustomerUpgradeId", SqlDbType.Int).Value = customerUpgradeId
             CM.CommandType = CommandType.StoredProcedure
             CN.Open()
-            Return CM.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return CM.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                CN.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -764,7 +774,12 @@ Namespace Model.Providers.Database
             CM.Parameters.Add("@CustomerAccount", SqlDbType.NVarChar).Value = maconomyAccount
             CM.CommandType = CommandType.StoredProcedure
             CN.Open()
-            Return CM.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return CM.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                CN.Close()
+                Throw
+            End Try
         End Function
     End Class
 End Namespace
