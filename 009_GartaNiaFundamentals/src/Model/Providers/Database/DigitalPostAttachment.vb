@@ -42,7 +42,7 @@ Namespace  Model.Providers.Database
           .ExecuteNonQuery()
        End With
       Catch ex As Exception
-
+        Throw
       Finally
         cn.Close()
       End Try
