@@ -559,8 +559,8 @@ Namespace Model.Providers.Database
 
 #Region "Save"
     ''' <summary>
-    ''' Asks the stored procedure to retry one message. A failure in opening or executing is caught
-    ''' here and not rethrown. The connection is closed in Finally either way.
+    ''' Asks the stored procedure to retry one message. A failure in opening or executing is logged
+    ''' here and rethrown. The connection is closed in Finally either way.
     ''' </summary>
     Public Overrides Sub Retry(messageId As Integer)
       Dim connection As New Microsoft.Data.SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
@@ -574,15 +574,16 @@ Namespace Model.Providers.Database
         command.ExecuteNonQuery()
 
       Catch ex As Exception
-
+        GartaNia.Fundamentals.Model.Log.LogException.LogFromServer(DatabaseProvider, ex, True)
+        Throw
       Finally
         connection.Close()
       End Try
     End Sub
 
     ''' <summary>
-    ''' Returns the id from the procedure's RETURN value. It returns 0 when anything before that
-    ''' read fails, because the exception is caught and not rethrown.
+    ''' Returns the id from the procedure's RETURN value. When anything before that read fails, the
+    ''' exception is logged and rethrown.
     ''' </summary>
     Public Overrides Function Save(message As Message) As Integer
       ''' <summary>
@@ -592,6 +593,7 @@ Namespace Model.Providers.Database
       Dim connection As New Microsoft.Data.SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
       Dim command As New Microsoft.Data.SqlClient.SqlCommand("DigitalPostMessage_Save", connection)
       Dim newObjectId As Integer = 0
+      Dim saved As Boolean = False
       Dim logAction As Model.DigitalPost.Log.LogActionEnum
 
       ' Decided before the call, from the message as passed in, and used for the log entry written
@@ -629,10 +631,13 @@ Namespace Model.Providers.Database
         connection.Open()
         command.ExecuteNonQuery()
         newObjectId = CInt(command.Parameters.Item("@ReturnId").Value)
+        saved = True
         ' Runs only after the save succeeded. If logging throws, newObjectId is already set and is
         ' still returned.
         Model.DigitalPost.Log.Save(DatabaseProvider, Model.DigitalPost.Log.ObjectTypeEnum.Message, newObjectId, logAction)
       Catch ex As Exception
+        GartaNia.Fundamentals.Model.Log.LogException.LogFromServer(DatabaseProvider, ex, True)
+        If Not saved Then Throw
       Finally
         connection.Close()
       End Try
@@ -642,7 +647,7 @@ Namespace Model.Providers.Database
 
     ''' <summary>
     ''' Removes one message by id. The Delete log entry is written only if the procedure ran without
-    ''' an exception. Failures are caught and not rethrown.
+    ''' an exception. Failures are logged; a failure before the delete completed is rethrown.
     ''' </summary>
     Public Overrides Sub Delete(messageId As Integer)
       ''' <summary>
@@ -651,14 +656,18 @@ Namespace Model.Providers.Database
 
       Dim connection As New Microsoft.Data.SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
       Dim command As New Microsoft.Data.SqlClient.SqlCommand("DigitalPostMessage_Delete", connection)
+      Dim deleted As Boolean = False
 
       Try
         command.Parameters.Add("@Id", SqlDbType.Int).Value = messageId
         command.CommandType = CommandType.StoredProcedure
         connection.Open()
         command.ExecuteNonQuery()
+        deleted = True
         Model.DigitalPost.Log.Save(DatabaseProvider, Model.DigitalPost.Log.ObjectTypeEnum.Message, messageId, Model.DigitalPost.Log.LogActionEnum.Delete)
       Catch ex As Exception
+        GartaNia.Fundamentals.Model.Log.LogException.LogFromServer(DatabaseProvider, ex, True)
+        If Not deleted Then Throw
       Finally
         connection.Close()
       End Try
@@ -733,7 +742,12 @@ Namespace Model.Providers.Database
 
       command.CommandType = CommandType.StoredProcedure
       connection.Open()
-      Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        connection.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
@@ -874,7 +888,12 @@ Namespace Model.Providers.Database
 
       command.CommandType = CommandType.StoredProcedure
       connection.Open()
-      Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        connection.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
@@ -967,7 +986,12 @@ Namespace Model.Providers.Database
 
       command.CommandType = CommandType.StoredProcedure
       connection.Open()
-      Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        connection.Close()
+        Throw
+      End Try
     End Function
 
     Private Function DigitalPostMessage_LoadByDocumentId_DR(documentId As Integer) As Microsoft.Data.SqlClient.SqlDataReader
@@ -979,7 +1003,12 @@ Namespace Model.Providers.Database
 
       command.CommandType = CommandType.StoredProcedure
       connection.Open()
-      Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        connection.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
