@@ -68,7 +68,7 @@ Namespace Model.Providers.Database
 
         ''' <summary>
         ''' The id list goes to the procedure as a single string, and any parsing of it happens
-        ''' there. Errors are caught and not reported to the caller.
+        ''' there. Errors are logged and not reported to the caller.
         ''' </summary>
         Public Overrides Sub RetryFailed(ByVal messageIdList As String)
 
@@ -80,6 +80,7 @@ Namespace Model.Providers.Database
                 Conn.Open()
                 Comm.ExecuteNonQuery()
             Catch ex As Exception
+                GartaNia.Fundamentals.Model.Log.LogException.LogFromServer(DatabaseProvider, ex, True)
             Finally
                 Conn.Close()
             End Try
@@ -104,7 +105,12 @@ Namespace Model.Providers.Database
 
             ' The reader owns the connection through CloseConnection, and dr.Close in
             ' LoadBySystemId is what closes it.
-            Return Comm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return Comm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                Conn.Close()
+                Throw
+            End Try
         End Function
 
         Public Overrides Sub Save(ByVal message As Model.DigitalPost.DigitalPostReceivedMessage, importOnly As Boolean)
@@ -141,6 +147,9 @@ Namespace Model.Providers.Database
                 Conn.Open()
                 Comm.ExecuteNonQuery()
                 Dim Returnvalue As Integer = CInt(Comm.Parameters("@ReturnId").Value)
+                If message.Id = 0 Then
+                    message.Id = Returnvalue
+                End If
 
                 ' Returning from inside Try still runs Finally, so the connection is closed on
                 ' this path too.
