@@ -43,7 +43,13 @@ Namespace Model.Providers.Database
 
             Dim dr As DigitalPostReceiverSystem_Load = Nothing
             Try
-                dr = New DigitalPostReceiverSystem_Load(DigitalPostReceiverSystem_LoadAll_DR(checkPermissions))
+                Dim reader As SqlDataReader = DigitalPostReceiverSystem_LoadAll_DR(checkPermissions)
+                Try
+                    dr = New DigitalPostReceiverSystem_Load(reader)
+                Catch
+                    reader.Close()
+                    Throw
+                End Try
 
                 While dr.Read
                     Dim DigitalPostReceiverSystem As New Model.DigitalPost.DigitalPostReceiverSystem(DatabaseProvider)
@@ -66,7 +72,13 @@ Namespace Model.Providers.Database
             Dim DigitalPostReceiverSystem As Model.DigitalPost.DigitalPostReceiverSystem = Nothing
             Dim dr As DigitalPostReceiverSystem_Load = Nothing
             Try
-                dr = New DigitalPostReceiverSystem_Load(DigitalPostReceiverSystem_LoadById_DR(id))
+                Dim reader As SqlDataReader = DigitalPostReceiverSystem_LoadById_DR(id)
+                Try
+                    dr = New DigitalPostReceiverSystem_Load(reader)
+                Catch
+                    reader.Close()
+                    Throw
+                End Try
 
                 ' Only the first row is read, and Nothing is returned when no row has this id.
                 If dr.Read Then
@@ -125,8 +137,11 @@ Namespace Model.Providers.Database
 
             Comm.CommandType = CommandType.StoredProcedure
             Conn.Open()
-            Comm.ExecuteNonQuery()
-            Conn.Close()
+            Try
+                Comm.ExecuteNonQuery()
+            Finally
+                Conn.Close()
+            End Try
 
             ' Any nonzero RETURN value becomes True and zero becomes False. The value stays
             ' readable after the connection was closed above.
@@ -177,7 +192,12 @@ Namespace Model.Providers.Database
             ' With CloseConnection the reader owns the connection, so closing the reader closes
             ' it. That is why LoadAll and LoadById close dr in Finally and keep no reference to
             ' Conn.
-            Return Comm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return Comm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                Conn.Close()
+                Throw
+            End Try
         End Function
         Private Function DigitalPostReceiverSystem_LoadById_DR(ByVal id As Integer) As SqlDataReader
             Dim Conn As New SqlConnection(DatabaseProvider.ConnectionString)
@@ -188,7 +208,12 @@ Namespace Model.Providers.Database
             Comm.CommandType = CommandType.StoredProcedure
             Conn.Open()
 
-            Return Comm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return Comm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                Conn.Close()
+                Throw
+            End Try
         End Function
 
         Private Class DigitalPostReceiverSystem_Load
