@@ -35,6 +35,7 @@ Namespace Model.Providers.Database
                 CN.Open()
                 CM.ExecuteNonQuery()
             Catch e As Exception
+                Throw
             Finally
                 CN.Close()
             End Try
@@ -129,9 +130,12 @@ Namespace Model.Providers.Database
             CM.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
             CM.CommandType = CommandType.StoredProcedure
 
-            CN.Open()
-            CM.ExecuteNonQuery()
-            CN.Close()
+            Try
+                CN.Open()
+                CM.ExecuteNonQuery()
+            Finally
+                CN.Close()
+            End Try
 
             ' Return values stay on the parameter after the connection is closed, so it can still
             ' be read here.
@@ -182,7 +186,12 @@ Namespace Model.Providers.Database
             CM.CommandType = CommandType.StoredProcedure
 
             CN.Open()
-            Return CM.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return CM.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                CN.Close()
+                Throw
+            End Try
         End Function
 
         Private Function DigitalPostSenderSystem_LoadById_DR(id As Integer) As SqlClient.SqlDataReader
@@ -192,7 +201,12 @@ Namespace Model.Providers.Database
             CM.CommandType = CommandType.StoredProcedure
 
             CN.Open()
-            Return CM.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return CM.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                CN.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
