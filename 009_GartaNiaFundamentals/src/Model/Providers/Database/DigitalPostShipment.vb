@@ -170,8 +170,8 @@ Namespace Model.Providers.Database
       Dim cn As New SqlConnection(DatabaseProvider.ConnectionString)
       Dim cmd As New SqlCommand("DigitalPostShipment_Save", cn)
 
-      ' This stays 0 if anything in the Try throws before the returned id is read, and 0 is what
-      ' the caller then receives.
+      ' This stays 0 until the returned id is read. If anything in the Try throws, the cause is
+      ' passed to the caller wrapped with the method name.
       Dim shipmentId = 0
       Dim logAction As DigitalPost.Log.LogActionEnum
       ' The log action is chosen from the object's state before the save runs.
@@ -241,6 +241,7 @@ Namespace Model.Providers.Database
         DigitalPost.Log.Save(Me.DatabaseProvider, DigitalPost.Log.ObjectTypeEnum.Shipment, shipmentId, logAction)
 
       Catch ex As Exception
+        Throw New Exception("DataBase provider DigitalPostShipment.Save", ex)
       Finally
         cn.Close()
       End Try
@@ -289,7 +290,12 @@ Namespace Model.Providers.Database
 
       ' CommandBehavior.CloseConnection ties the connection to the returned reader. The caller
       ' must close the reader, which it does in its Finally block, or the connection stays open.
-      Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        cn.Close()
+        Throw
+      End Try
 
     End Function
 
