@@ -420,6 +420,7 @@ Partial Public Class Document
             _HtmErrorMessage = GartaNiaDB.SQLDataReader.GetOrdinal("HtmErrorMessage")
             _ImageSize = GartaNiaDB.SQLDataReader.GetOrdinal("ImageSize")
             _PathToPdf = GartaNiaDB.SQLDataReader.GetOrdinal("PathToPdf")
+            _PathToPdfA = GartaNiaDB.SQLDataReader.GetOrdinal("PathToPdfA")
             _CertifiedBySigning = GartaNiaDB.SQLDataReader.GetOrdinal("CertifiedBySigning")
             _ReadOnlyExtension = GartaNiaDB.SQLDataReader.GetOrdinal("ReadOnlyExtension")
             _AutomaticDiscardingState = GartaNiaDB.SQLDataReader.GetOrdinal("AutomaticDiscardingState")
