@@ -1103,6 +1103,7 @@ Namespace Model.Providers.Database
                 _LetterMailingListId = GartaNiaDB.SQLDataReader.GetOrdinal("LetterMailingListId")
                 _Description = GartaNiaDB.SQLDataReader.GetOrdinal("Description")
                 _PathToThumbnail = GartaNiaDB.SQLDataReader.GetOrdinal("PathToThumbnail")
+                _PathToPreview = GartaNiaDB.SQLDataReader.GetOrdinal("PathToPreview")
                 _PathToPdf = GartaNiaDB.SQLDataReader.GetOrdinal("PathToPdf")
                 _PathToPdfA = GartaNiaDB.SQLDataReader.GetOrdinal("PathToPdfA")
                 _Path = GartaNiaDB.SQLDataReader.GetOrdinal("Path")
