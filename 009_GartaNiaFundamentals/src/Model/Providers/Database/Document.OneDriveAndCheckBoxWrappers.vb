@@ -115,6 +115,7 @@ Namespace Model.Providers.Database
         _HasShortcut = GartaNiaDB.SQLDataReader.GetOrdinal("HasShortcut")
         _ArchivingAction = GartaNiaDB.SQLDataReader.GetOrdinal("ArchivingAction")
         _DeliveryType = GartaNiaDB.SQLDataReader.GetOrdinal("DeliveryType")
+        _TemplateVersion = GartaNiaDB.SQLDataReader.GetOrdinal("TemplateVersion")
         _Confidential = GartaNiaDB.SQLDataReader.GetOrdinal("Confidential")
         _IdentityType = GartaNiaDB.SQLDataReader.GetOrdinal("IdentityType")
         _IdentityValue = GartaNiaDB.SQLDataReader.GetOrdinal("IdentityValue")
