@@ -157,7 +157,12 @@ Namespace Model.Providers.Database
 			cn.Open()
 			' CloseConnection ties the connection's lifetime to the reader, so whoever receives
 			' this reader must close it to release the connection.
-			Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				cn.Close()
+				Throw
+			End Try
 		End Function
 
 
