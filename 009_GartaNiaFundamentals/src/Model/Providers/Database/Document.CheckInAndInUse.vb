@@ -52,6 +52,9 @@ Namespace Model.Providers.Database
                     End If
                 End Try
             End While
+            If Not isRunOK Then
+                Throw New Exception("Error checking in the document")
+            End If
             Return documentVersionId
 
         End Function
@@ -178,9 +181,12 @@ Namespace Model.Providers.Database
             command.Parameters.Add("@prev_pathToThumbnail", SqlDbType.NVarChar, -1).Direction = ParameterDirection.Output
             command.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
             command.CommandType = CommandType.StoredProcedure
-            conn.Open()
-            command.ExecuteNonQuery()
-            conn.Close()
+            Try
+                conn.Open()
+                command.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
 
             ' On DBNull the caller's ByRef value is left as it was. The check below then
             ' guarantees the caller never gets Nothing back.
@@ -435,7 +441,12 @@ Namespace Model.Providers.Database
 
             command.CommandType = CommandType.StoredProcedure
             conn.Open()
-            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
