@@ -146,7 +146,12 @@ Namespace Model.Providers.Database
 
             connection.Open()
 
-            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connection.Close()
+                Throw
+            End Try
         End Function
 
 #End Region
@@ -155,7 +160,7 @@ Namespace Model.Providers.Database
 
         ''' <summary>
         ''' Sends the id list as one string together with the current user's id. Nothing is
-        ''' returned, and the connection is closed only after ExecuteNonQuery succeeds.
+        ''' returned, and the connection is closed even when ExecuteNonQuery throws.
         ''' </summary>
         Public Overrides Sub UpdateAllMarkedInLIst(documentsIds As String)
             Dim connection As New SqlConnection(DatabaseProvider.ConnectionString)
@@ -166,11 +171,13 @@ Namespace Model.Providers.Database
             command.Parameters.Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.UserId
             command.CommandType = CommandType.StoredProcedure
 
-            connection.Open()
+            Try
+                connection.Open()
 
-            command.ExecuteNonQuery()
-
-            connection.Close()
+                command.ExecuteNonQuery()
+            Finally
+                connection.Close()
+            End Try
         End Sub
 
 #End Region
@@ -302,7 +309,12 @@ Namespace Model.Providers.Database
 
             connection.Open()
 
-            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connection.Close()
+                Throw
+            End Try
         End Function
 
 #End Region
@@ -412,7 +424,12 @@ Namespace Model.Providers.Database
 
             connection.Open()
 
-            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connection.Close()
+                Throw
+            End Try
         End Function
 
 #End Region
@@ -502,7 +519,12 @@ Namespace Model.Providers.Database
 
             connection.Open()
 
-            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connection.Close()
+                Throw
+            End Try
         End Function
 
 #End Region
@@ -585,7 +607,12 @@ Namespace Model.Providers.Database
 
             connection.Open()
 
-            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connection.Close()
+                Throw
+            End Try
         End Function
 
 #End Region
@@ -632,7 +659,12 @@ Namespace Model.Providers.Database
 
             connection.Open()
 
-            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connection.Close()
+                Throw
+            End Try
         End Function
 
 #End Region
