@@ -112,7 +112,12 @@ Namespace Model.Providers.Database
             ' CommandBehavior.CloseConnection ties the connection's lifetime to the reader. The
             ' connection opened here stays open until the caller closes the reader, so every
             ' caller must close the reader in a Finally block.
-            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
 
         Private Overloads Sub FillProperties(ByVal ObjectData As Model.Document, ByVal dr As Document.DocumentLoadByTitle)
@@ -282,7 +287,12 @@ Namespace Model.Providers.Database
             cm.CommandType = CommandType.StoredProcedure
 
             cn.Open()
-            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
 #End Region
 
@@ -340,7 +350,12 @@ Namespace Model.Providers.Database
             cm.CommandType = CommandType.StoredProcedure
 
             cn.Open()
-            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
 #End Region
 
@@ -401,7 +416,12 @@ Namespace Model.Providers.Database
             cm.CommandType = CommandType.StoredProcedure
 
             cn.Open()
-            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
 #End Region
 
@@ -462,7 +482,12 @@ Namespace Model.Providers.Database
             cm.CommandType = CommandType.StoredProcedure
 
             cn.Open()
-            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
 #End Region
 
@@ -500,7 +525,7 @@ Namespace Model.Providers.Database
                 ' reader has been closed, so dr.Close must run before this read. Moving the read
                 ' above the close, or into the loop, would return an empty value instead of the
                 ' count.
-                documentCountFromStartRow = System.Convert.ToInt32(cm.Parameters("@DocumentCountFromStartRow").Value)
+                If cm IsNot Nothing Then documentCountFromStartRow = System.Convert.ToInt32(cm.Parameters("@DocumentCountFromStartRow").Value)
             End Try
 
             Return alDocuments
@@ -577,7 +602,12 @@ Namespace Model.Providers.Database
             'return command as out-parameter
             currentSqlCommand = cm
 
-            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
 #End Region
 
@@ -668,7 +698,12 @@ Namespace Model.Providers.Database
             cm.CommandType = CommandType.StoredProcedure
 
             cn.Open()
-            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
 #End Region
 
@@ -687,8 +722,11 @@ Namespace Model.Providers.Database
             cn.Open()
             ' ExecuteScalar reads only the first column of the first row; any further rows or
             ' columns are ignored.
-            result = cm.ExecuteScalar.ToString()
-            cn.Close()
+            Try
+                result = System.Convert.ToString(cm.ExecuteScalar())
+            Finally
+                cn.Close()
+            End Try
 
             Return result
         End Function
