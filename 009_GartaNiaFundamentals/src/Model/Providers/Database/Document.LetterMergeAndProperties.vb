@@ -20,12 +20,15 @@ Partial Public Class Document : Inherits GartaNia.Fundamentals.Model.Providers.D
 		command.Parameters.Add("@DocumentId", SqlDbType.NVarChar, 255).Value = documentId
 		command.CommandType = CommandType.StoredProcedure
 
-		connection.Open()
-
 		Dim result As String
-		' A NULL first column comes back as an empty string.
-		result = command.ExecuteScalar().ToString
-		connection.Close()
+		Try
+			connection.Open()
+
+			' A NULL first column comes back as an empty string.
+			result = command.ExecuteScalar().ToString
+		Finally
+			connection.Close()
+		End Try
 
 		Return result
 	End Function
@@ -147,7 +150,12 @@ Partial Public Class Document : Inherits GartaNia.Fundamentals.Model.Providers.D
 		connection.Open()
 		' CommandBehavior.CloseConnection ties the connection's lifetime to the reader. The caller
 		' owns the reader, and closing it in the caller's Finally is what releases the connection.
-		Return command.ExecuteReader(CommandBehavior.CloseConnection)
+		Try
+			Return command.ExecuteReader(CommandBehavior.CloseConnection)
+		Catch
+			connection.Close()
+			Throw
+		End Try
 	End Function
 
 #End Region
@@ -204,9 +212,12 @@ Partial Public Class Document : Inherits GartaNia.Fundamentals.Model.Providers.D
 		command.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
 		command.CommandType = CommandType.StoredProcedure
 
-		connection.Open()
-		command.ExecuteNonQuery()
-		connection.Close()
+		Try
+			connection.Open()
+			command.ExecuteNonQuery()
+		Finally
+			connection.Close()
+		End Try
 
 		' The procedure's return value becomes the new version id. It is written back into the
 		' caller's DocumentVersion before being returned, so the object passed in is changed by
@@ -452,7 +463,12 @@ Partial Public Class Document : Inherits GartaNia.Fundamentals.Model.Providers.D
 		connection.Open()
 		' The caller must close the returned reader, because CloseConnection makes that close
 		' release the connection as well.
-		Return command.ExecuteReader(CommandBehavior.CloseConnection)
+		Try
+			Return command.ExecuteReader(CommandBehavior.CloseConnection)
+		Catch
+			connection.Close()
+			Throw
+		End Try
 	End Function
 
 #End Region
@@ -572,10 +588,13 @@ Partial Public Class Document : Inherits GartaNia.Fundamentals.Model.Providers.D
 		End If
 		command.CommandType = CommandType.StoredProcedure
 
-		connection.Open()
+		Try
+			connection.Open()
 
-		command.ExecuteNonQuery()
-		connection.Close()
+			command.ExecuteNonQuery()
+		Finally
+			connection.Close()
+		End Try
 	End Sub
 
 #End Region
@@ -591,9 +610,12 @@ Partial Public Class Document : Inherits GartaNia.Fundamentals.Model.Providers.D
 		command.Parameters.Add("@UseAsSource", SqlDbType.Int).Value = useAsSource
 		command.CommandType = CommandType.StoredProcedure
 
-		connection.Open()
-		command.ExecuteNonQuery()
-		connection.Close()
+		Try
+			connection.Open()
+			command.ExecuteNonQuery()
+		Finally
+			connection.Close()
+		End Try
 	End Sub
 
 #End Region
@@ -625,9 +647,12 @@ Partial Public Class Document : Inherits GartaNia.Fundamentals.Model.Providers.D
 		' Locks taken through this method are always recorded as not locked by file.
 		command.Parameters.Add("@LockedByFile", SqlDbType.Bit).Value = False
 		command.CommandType = CommandType.StoredProcedure
-		connection.Open()
-		command.ExecuteNonQuery()
-		connection.Close()
+		Try
+			connection.Open()
+			command.ExecuteNonQuery()
+		Finally
+			connection.Close()
+		End Try
 	End Sub
 
 #End Region
@@ -653,9 +678,12 @@ Partial Public Class Document : Inherits GartaNia.Fundamentals.Model.Providers.D
 		' Unlocks made here are always recorded as not unlocked by file.
 		command.Parameters.Add("@UnlockedByFile", SqlDbType.Bit).Value = False
 		command.CommandType = CommandType.StoredProcedure
-		connection.Open()
-		command.ExecuteNonQuery()
-		connection.Close()
+		Try
+			connection.Open()
+			command.ExecuteNonQuery()
+		Finally
+			connection.Close()
+		End Try
 	End Sub
 
 #End Region
@@ -676,9 +704,12 @@ Partial Public Class Document : Inherits GartaNia.Fundamentals.Model.Providers.D
 			command.Parameters.Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.UserId
 		End If
 		command.CommandType = CommandType.StoredProcedure
-		connection.Open()
-		command.ExecuteNonQuery()
-		connection.Close()
+		Try
+			connection.Open()
+			command.ExecuteNonQuery()
+		Finally
+			connection.Close()
+		End Try
 	End Function
 
 #End Region
