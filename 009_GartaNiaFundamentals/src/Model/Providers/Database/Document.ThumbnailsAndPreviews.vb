@@ -28,10 +28,12 @@ Partial Public Class Document
     cm.Parameters.Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.UserId
     cm.CommandType = CommandType.StoredProcedure
 
-    cn.Open()
-    cm.ExecuteNonQuery()
-
-    cn.Close()
+    Try
+      cn.Open()
+      cm.ExecuteNonQuery()
+    Finally
+      cn.Close()
+    End Try
   End Function
 
   Public Overrides Function LoadThumbnailsAndPreviews(documentId As Integer) As GartaNiaDictionary(Of String, Byte())
@@ -84,9 +86,12 @@ Partial Public Class Document
     store.Parameters.Add("@DocumentId", SqlDbType.Int).Value = documentId
     store.CommandType = CommandType.StoredProcedure
 
-    cn.Open()
-    store.ExecuteNonQuery()
-    cn.Close()
+    Try
+      cn.Open()
+      store.ExecuteNonQuery()
+    Finally
+      cn.Close()
+    End Try
   End Sub
 
   Public Overrides Sub CreateThumbnailFromUploadedFile(documentId As Integer, uploadFileName As String, pageNumber As Integer)
@@ -145,20 +150,22 @@ Partial Public Class Document
     cm.Parameters.Add("@DocumentId", SqlDbType.Int).Value = documentId
     cm.CommandType = CommandType.StoredProcedure
 
-    cn.Open()
+    Try
+      cn.Open()
 
-    ' ExecuteScalar gives Nothing when no row comes back and DBNull for a NULL column. TryCast
-    ' turns both, and any non-string value, into Nothing.
-    Dim result As String = TryCast(cm.ExecuteScalar(), String)
+      ' ExecuteScalar gives Nothing when no row comes back and DBNull for a NULL column. TryCast
+      ' turns both, and any non-string value, into Nothing.
+      Dim result As String = TryCast(cm.ExecuteScalar(), String)
 
-    ' Callers always get a string, never Nothing.
-    If result Is Nothing Then
-      result = String.Empty
-    End If
+      ' Callers always get a string, never Nothing.
+      If result Is Nothing Then
+        result = String.Empty
+      End If
 
-    cn.Close()
-
-    Return result
+      Return result
+    Finally
+      cn.Close()
+    End Try
   End Function
 
   Public Overrides Sub MakeThumbnailDefault(documentId As Integer, pageNumber As Integer)
@@ -192,9 +199,12 @@ Partial Public Class Document
     cm.Parameters.Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.UserId
     cm.CommandType = CommandType.StoredProcedure
 
-    cn.Open()
-    cm.ExecuteNonQuery()
-    cn.Close()
+    Try
+      cn.Open()
+      cm.ExecuteNonQuery()
+    Finally
+      cn.Close()
+    End Try
   End Sub
 
   Public Overrides Function GetDailyMailDocumentsCount() As Integer
@@ -203,11 +213,14 @@ Partial Public Class Document
     cm.Parameters.Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.UserId
     cm.CommandType = CommandType.StoredProcedure
 
-    cn.Open()
-    ' If no row comes back, CInt(Nothing) gives 0. A NULL result throws InvalidCastException.
-    Dim count As Integer = CInt(cm.ExecuteScalar())
-    cn.Close()
-    Return count
+    Try
+      cn.Open()
+      ' If no row comes back, CInt(Nothing) gives 0. A NULL result throws InvalidCastException.
+      Dim count As Integer = CInt(cm.ExecuteScalar())
+      Return count
+    Finally
+      cn.Close()
+    End Try
   End Function
 
   Public Overrides Function CanViewDailyMailDocument(documentId As Integer, userId As Integer) As Boolean
@@ -224,9 +237,12 @@ Partial Public Class Document
     End With
     cm.CommandType = CommandType.StoredProcedure
 
-    cn.Open()
-    cm.ExecuteNonQuery()
-    cn.Close()
+    Try
+      cn.Open()
+      cm.ExecuteNonQuery()
+    Finally
+      cn.Close()
+    End Try
 
     ' Any non-zero return value means True, and 0 means False.
     Return CBool(cm.Parameters("@ReturnId").Value)
@@ -240,9 +256,12 @@ Partial Public Class Document
     cm.Parameters.Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.UserId
     cm.CommandType = CommandType.StoredProcedure
 
-    cn.Open()
-    cm.ExecuteNonQuery()
-    cn.Close()
+    Try
+      cn.Open()
+      cm.ExecuteNonQuery()
+    Finally
+      cn.Close()
+    End Try
   End Sub
 
   Public Overrides Function LoadByIdentity(identity As String) As GartaNiaObjectList(Of Model.Document)
@@ -338,7 +357,12 @@ Partial Public Class Document
 
     cn.Open()
 
-    Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+    Try
+      Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+    Catch
+      cn.Close()
+      Throw
+    End Try
   End Function
 
   ''' <summary>
@@ -375,7 +399,12 @@ Partial Public Class Document
 
     cn.Open()
 
-    Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+    Try
+      Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+    Catch
+      cn.Close()
+      Throw
+    End Try
   End Function
 
   ''' <summary>
@@ -473,13 +502,15 @@ Partial Public Class Document
     cm.Parameters.Add("@DocumentId", SqlDbType.Int).Value = documentId
     cm.CommandType = CommandType.StoredProcedure
 
-    cn.Open()
-    ' With no row, CDate(Nothing) gives Date.MinValue (0001-01-01). A NULL value throws
-    ' InvalidCastException.
-    Dim date_ As Date = CDate(cm.ExecuteScalar())
-    cn.Close()
-
-    Return date_
+    Try
+      cn.Open()
+      ' With no row, CDate(Nothing) gives Date.MinValue (0001-01-01). A NULL value throws
+      ' InvalidCastException.
+      Dim date_ As Date = CDate(cm.ExecuteScalar())
+      Return date_
+    Finally
+      cn.Close()
+    End Try
   End Function
 
 #Region "WO permissions evaluation"
@@ -518,7 +549,12 @@ Partial Public Class Document
 
     cn.Open()
 
-    Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+    Try
+      Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+    Catch
+      cn.Close()
+      Throw
+    End Try
   End Function
 
 #End Region
@@ -653,7 +689,12 @@ Partial Public Class Document
 
     cn.Open()
 
-    Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+    Try
+      Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+    Catch
+      cn.Close()
+      Throw
+    End Try
   End Function
 
   ''' <summary>
