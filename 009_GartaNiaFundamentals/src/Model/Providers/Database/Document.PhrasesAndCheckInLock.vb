@@ -82,7 +82,12 @@ Partial Public Class Document
         ' CommandBehavior.CloseConnection ties the connection's life to the returned reader, so
         ' the connection stays open until the caller closes that reader. Every caller here closes
         ' it in a Finally block.
-        Return command.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            sqlConnection.Close()
+            Throw
+        End Try
     End Function
 
     ''' <summary>
@@ -160,7 +165,12 @@ Partial Public Class Document
 
         command.CommandType = CommandType.StoredProcedure
         sqlConnection.Open()
-        Return command.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            sqlConnection.Close()
+            Throw
+        End Try
     End Function
 
     Public Overrides Function GetDocumentsInformationByName(documentName As String, extension As String, fileId As Integer, parentNodeId As Integer, parentType As NodeType, relativePath As String) As DocumentVersionUpdateInfo
@@ -214,7 +224,12 @@ Partial Public Class Document
         command.CommandType = CommandType.StoredProcedure
         sqlConnection.Open()
 
-        Return command.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            sqlConnection.Close()
+            Throw
+        End Try
     End Function
 
     Public Overrides Sub SaveSigningRoleTypeId(ByVal documentId As Integer, ByVal newSigningRoleTypeId As Integer, Optional UserId As Integer = 0)
@@ -393,9 +408,12 @@ Partial Public Class Document
         command.Parameters.Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.UserId
         command.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
         command.CommandType = CommandType.StoredProcedure
-        sqlconnection.Open()
-        command.ExecuteNonQuery()
-        sqlconnection.Close()
+        Try
+            sqlconnection.Open()
+            command.ExecuteNonQuery()
+        Finally
+            sqlconnection.Close()
+        End Try
         ' The return value is read after Close. A return-value parameter keeps its value once the
         ' command has executed. Any nonzero result becomes True.
         Return CBool(command.Parameters("@ReturnId").Value)
@@ -407,9 +425,12 @@ Partial Public Class Document
         command.Parameters.Add("@DocumentId", SqlDbType.Int).Value = documentId
         command.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
         command.CommandType = CommandType.StoredProcedure
-        sqlconnection.Open()
-        command.ExecuteNonQuery()
-        sqlconnection.Close()
+        Try
+            sqlconnection.Open()
+            command.ExecuteNonQuery()
+        Finally
+            sqlconnection.Close()
+        End Try
         ' Any nonzero return value means the document is native. 0 means it is not.
         Return CBool(command.Parameters("@ReturnId").Value)
     End Function
@@ -463,7 +484,12 @@ Partial Public Class Document
 
         command.CommandType = CommandType.StoredProcedure
         sqlConnection.Open()
-        Return command.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            sqlConnection.Close()
+            Throw
+        End Try
     End Function
 
     Public Overrides Function LoadByNodeId(fileId As Integer, nodeTypeId As Integer, userId As Integer, statusId As Integer, loadCustomData As Boolean) As GartaNiaObjectList(Of Fundamentals.Model.Document)
@@ -504,7 +530,12 @@ Partial Public Class Document
 
         command.CommandType = CommandType.StoredProcedure
         sqlConnection.Open()
-        Return command.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            sqlConnection.Close()
+            Throw
+        End Try
     End Function
 
     ''' <summary>
