@@ -316,18 +316,19 @@ Namespace Model.Providers.Database
         ''' </summary>
         Public Overrides Sub SavedHtml(documentVersionId As Integer, errorMessage As String)
 
-            Dim cn = New Microsoft.Data.SqlClient.SqlConnection(Me.DatabaseProvider.ConnectionString)
-            Dim cmd As Microsoft.Data.SqlClient.SqlCommand = New Microsoft.Data.SqlClient.SqlCommand("Document_SavedHtml", cn)
-            Dim param As Microsoft.Data.SqlClient.SqlParameter
+            Using cn = New Microsoft.Data.SqlClient.SqlConnection(Me.DatabaseProvider.ConnectionString)
+                Dim cmd As Microsoft.Data.SqlClient.SqlCommand = New Microsoft.Data.SqlClient.SqlCommand("Document_SavedHtml", cn)
+                Dim param As Microsoft.Data.SqlClient.SqlParameter
 
-            param = cmd.Parameters.Add("@documentVersionId", SqlDbType.Int)
-            param.Value = documentVersionId
-            param = cmd.Parameters.Add("@errorMessage", SqlDbType.VarChar)
-            param.Value = errorMessage
-            cmd.CommandType = CommandType.StoredProcedure
+                param = cmd.Parameters.Add("@documentVersionId", SqlDbType.Int)
+                param.Value = documentVersionId
+                param = cmd.Parameters.Add("@errorMessage", SqlDbType.VarChar)
+                param.Value = errorMessage
+                cmd.CommandType = CommandType.StoredProcedure
 
-            cn.Open()
-            cmd.ExecuteNonQuery()
+                cn.Open()
+                cmd.ExecuteNonQuery()
+            End Using
         End Sub
 #End Region
 
@@ -338,18 +339,19 @@ Namespace Model.Providers.Database
         ''' </summary>
         Public Overrides Sub SavedPdf(documentVersionId As Integer, errorMessage As String)
 
-            Dim cn = New Microsoft.Data.SqlClient.SqlConnection(Me.DatabaseProvider.ConnectionString)
-            Dim cmd As Microsoft.Data.SqlClient.SqlCommand = New Microsoft.Data.SqlClient.SqlCommand("Document_SavedPdf", cn)
-            Dim param As Microsoft.Data.SqlClient.SqlParameter
+            Using cn = New Microsoft.Data.SqlClient.SqlConnection(Me.DatabaseProvider.ConnectionString)
+                Dim cmd As Microsoft.Data.SqlClient.SqlCommand = New Microsoft.Data.SqlClient.SqlCommand("Document_SavedPdf", cn)
+                Dim param As Microsoft.Data.SqlClient.SqlParameter
 
-            param = cmd.Parameters.Add("@documentVersionId", SqlDbType.Int)
-            param.Value = documentVersionId
-            param = cmd.Parameters.Add("@errorMessage", SqlDbType.VarChar)
-            param.Value = errorMessage
-            cmd.CommandType = CommandType.StoredProcedure
+                param = cmd.Parameters.Add("@documentVersionId", SqlDbType.Int)
+                param.Value = documentVersionId
+                param = cmd.Parameters.Add("@errorMessage", SqlDbType.VarChar)
+                param.Value = errorMessage
+                cmd.CommandType = CommandType.StoredProcedure
 
-            cn.Open()
-            cmd.ExecuteNonQuery()
+                cn.Open()
+                cmd.ExecuteNonQuery()
+            End Using
         End Sub
 
 #End Region
@@ -406,9 +408,12 @@ Namespace Model.Providers.Database
             param.Value = CInt(offlineState)
             command.CommandType = CommandType.StoredProcedure
 
-            connection.Open()
-            command.ExecuteNonQuery()
-            connection.Close()
+            Try
+                connection.Open()
+                command.ExecuteNonQuery()
+            Finally
+                connection.Close()
+            End Try
 
             ' Usage is logged only after the procedure returns without error. If ExecuteNonQuery
             ' throws, this line is never reached.
@@ -432,11 +437,14 @@ Namespace Model.Providers.Database
             param = cmd.Parameters.Add("@Id", SqlDbType.Int)
             param.Value = documentId
             cmd.CommandType = CommandType.StoredProcedure
-            cn.Open()
-            ' If the procedure returns no rows, ExecuteScalar gives Nothing and CInt turns that
-            ' into 0. A DBNull result makes CInt throw InvalidCastException instead.
-            attachmentCount = CInt(cmd.ExecuteScalar)
-            cn.Close()
+            Try
+                cn.Open()
+                ' If the procedure returns no rows, ExecuteScalar gives Nothing and CInt turns that
+                ' into 0. A DBNull result makes CInt throw InvalidCastException instead.
+                attachmentCount = CInt(cmd.ExecuteScalar)
+            Finally
+                cn.Close()
+            End Try
             Return attachmentCount
         End Function
 #End Region
@@ -458,7 +466,12 @@ Namespace Model.Providers.Database
             cmd.CommandType = CommandType.StoredProcedure
 
             cn.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
         Private Function Document_GetSearchDataCompleteById_DR(id As Integer) As Microsoft.Data.SqlClient.SqlDataReader
             Dim cn As New Microsoft.Data.SqlClient.SqlConnection(Me.DatabaseProvider.ConnectionString)
@@ -471,7 +484,12 @@ Namespace Model.Providers.Database
             cmd.CommandType = CommandType.StoredProcedure
 
             cn.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
         Private Function Document_LoadWordDocument_DR(DocumentStoreId As Integer) As Microsoft.Data.SqlClient.SqlDataReader
             Dim cn As New Microsoft.Data.SqlClient.SqlConnection(Me.DatabaseProvider.ConnectionString)
@@ -484,7 +502,12 @@ Namespace Model.Providers.Database
             cmd.CommandType = CommandType.StoredProcedure
 
             cn.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
         ''' <summary>
         ''' The current DatabaseProvider.UserId is sent with the id, so the result depends on which
@@ -503,7 +526,12 @@ Namespace Model.Providers.Database
             cmd.CommandType = CommandType.StoredProcedure
 
             cn.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
         ''' <summary>
         ''' This passes the file id together with the current user.
@@ -521,7 +549,12 @@ Namespace Model.Providers.Database
             cmd.CommandType = CommandType.StoredProcedure
 
             cn.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
         ''' <summary>
         ''' This passes the parent id together with the current user.
@@ -539,7 +572,12 @@ Namespace Model.Providers.Database
             cmd.CommandType = CommandType.StoredProcedure
 
             cn.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
 
 #End Region
@@ -564,10 +602,13 @@ Namespace Model.Providers.Database
             param = cmd.Parameters.Add("@CheckOutPath", SqlDbType.NVarChar, 255)
             param.Value = checkOutPath
             cmd.CommandType = CommandType.StoredProcedure
-            cn.Open()
-            cmd.ExecuteNonQuery()
-            cn.Close()
-            cn.Dispose()
+            Try
+                cn.Open()
+                cmd.ExecuteNonQuery()
+            Finally
+                cn.Close()
+                cn.Dispose()
+            End Try
 
         End Function
         ''' <summary>
@@ -586,10 +627,13 @@ Namespace Model.Providers.Database
             param = cmd.Parameters.Add("@CheckOutPath", SqlDbType.NVarChar, 255)
             param.Value = checkOutPath
             cmd.CommandType = CommandType.StoredProcedure
-            cn.Open()
-            cmd.ExecuteNonQuery()
-            cn.Close()
-            cn.Dispose()
+            Try
+                cn.Open()
+                cmd.ExecuteNonQuery()
+            Finally
+                cn.Close()
+                cn.Dispose()
+            End Try
         End Sub
         ''' <summary>
         ''' Sends only the document id and path through Document_SaveCheckOutPath. No user id is
@@ -606,10 +650,13 @@ Namespace Model.Providers.Database
             param = cmd.Parameters.Add("@CheckOutPath", SqlDbType.NVarChar, 255)
             param.Value = checkOutPath
             cmd.CommandType = CommandType.StoredProcedure
-            cn.Open()
-            cmd.ExecuteNonQuery()
-            cn.Close()
-            cn.Dispose()
+            Try
+                cn.Open()
+                cmd.ExecuteNonQuery()
+            Finally
+                cn.Close()
+                cn.Dispose()
+            End Try
         End Sub
         ''' <summary>
         ''' The procedure receives document.Id, not the id argument. document must not be Nothing.
@@ -623,10 +670,13 @@ Namespace Model.Providers.Database
                 param = cmd.Parameters.Add("@DocumentId", SqlDbType.Int)
                 param.Value = document.Id
                 cmd.CommandType = CommandType.StoredProcedure
-                cn.Open()
-                cmd.ExecuteNonQuery()
-                cn.Close()
-                cn.Dispose()
+                Try
+                    cn.Open()
+                    cmd.ExecuteNonQuery()
+                Finally
+                    cn.Close()
+                    cn.Dispose()
+                End Try
             Catch ex As Exception
                 Throw New Exception(ex.Message, ex)
             End Try
