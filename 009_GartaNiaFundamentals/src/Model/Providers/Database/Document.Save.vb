@@ -287,19 +287,20 @@ Namespace Model.Providers.Database
 			Dim success As Boolean = True
 
 			Try
-				Dim con As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
-				Dim cmd As New SqlClient.SqlCommand("Document_SaveExtension", con)
-				With cmd.Parameters
-					.Add("@documentId", SqlDbType.Int).Value = documentId
-					.Add("@NewExtension", SqlDbType.NVarChar, 50).Value = newExtension
-					.Add("@LogAction", SqlDbType.Bit).Value = logAction
-					.Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.UserId
-				End With
-				cmd.CommandType = CommandType.StoredProcedure
-				con.Open()
-				cmd.ExecuteNonQuery()
-				con.Close()
-				con.Dispose()
+				Using con As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
+					Dim cmd As New SqlClient.SqlCommand("Document_SaveExtension", con)
+					With cmd.Parameters
+						.Add("@documentId", SqlDbType.Int).Value = documentId
+						.Add("@NewExtension", SqlDbType.NVarChar, 50).Value = newExtension
+						.Add("@LogAction", SqlDbType.Bit).Value = logAction
+						.Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.UserId
+					End With
+					cmd.CommandType = CommandType.StoredProcedure
+					con.Open()
+					cmd.ExecuteNonQuery()
+					con.Close()
+					con.Dispose()
+				End Using
 			Catch ex As Exception
 
 				Try
@@ -338,18 +339,19 @@ Namespace Model.Providers.Database
 			Dim success As Boolean = True
 
 			Try
-				Dim con As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
-				Dim cmd As New SqlClient.SqlCommand("Document_SaveEmailTemplateSubject", con)
-				With cmd.Parameters
-					.Add("@documentId", SqlDbType.Int).Value = documentId
-					.Add("@EmailSubject", SqlDbType.NVarChar, 255).Value = templateSubject
-					.Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.UserId
-				End With
-				cmd.CommandType = CommandType.StoredProcedure
-				con.Open()
-				cmd.ExecuteNonQuery()
-				con.Close()
-				con.Dispose()
+				Using con As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
+					Dim cmd As New SqlClient.SqlCommand("Document_SaveEmailTemplateSubject", con)
+					With cmd.Parameters
+						.Add("@documentId", SqlDbType.Int).Value = documentId
+						.Add("@EmailSubject", SqlDbType.NVarChar, 255).Value = templateSubject
+						.Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.UserId
+					End With
+					cmd.CommandType = CommandType.StoredProcedure
+					con.Open()
+					cmd.ExecuteNonQuery()
+					con.Close()
+					con.Dispose()
+				End Using
 			Catch ex As Exception
 
 				Try
@@ -494,7 +496,12 @@ Namespace Model.Providers.Database
 			End With
 			cmd.CommandType = CommandType.StoredProcedure
 			con.Open()
-			Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				con.Close()
+				Throw
+			End Try
 		End Function
 
 		Public Overrides Sub UpdateMRU(userId As Integer, recordId As Integer)
@@ -508,9 +515,12 @@ Namespace Model.Providers.Database
 			cmd.Parameters.Add("@LastUsed", SqlDbType.DateTime).Value = DateTime.Now.ToUniversalTime
 			cmd.Parameters.Add("@CheckConditionsForPDF", SqlDbType.Bit).Value = 0
 			cmd.CommandType = CommandType.StoredProcedure
-			con.Open()
-			cmd.ExecuteNonQuery()
-			con.Close()
+			Try
+				con.Open()
+				cmd.ExecuteNonQuery()
+			Finally
+				con.Close()
+			End Try
 		End Sub
 
 		''' <summary>
@@ -523,9 +533,12 @@ Namespace Model.Providers.Database
 			cmd.Parameters.Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.CurrentUser.UserId
 			cmd.Parameters.Add("@DocumentId", SqlDbType.Int).Value = documentId
 			cmd.CommandType = CommandType.StoredProcedure
-			con.Open()
-			cmd.ExecuteNonQuery()
-			con.Close()
+			Try
+				con.Open()
+				cmd.ExecuteNonQuery()
+			Finally
+				con.Close()
+			End Try
 
 		End Sub
 
@@ -536,9 +549,12 @@ Namespace Model.Providers.Database
 			cmd.Parameters.Add("@UserId", SqlDbType.Int).Value = userId
 			cmd.Parameters.Add("@DocumentId", SqlDbType.Int).Value = documentId
 			cmd.CommandType = CommandType.StoredProcedure
-			con.Open()
-			cmd.ExecuteNonQuery()
-			con.Close()
+			Try
+				con.Open()
+				cmd.ExecuteNonQuery()
+			Finally
+				con.Close()
+			End Try
 
 		End Sub
 
