@@ -196,9 +196,9 @@ Namespace Model.Providers.Database
     End Function
 
     ''' <summary>
-    ''' This method is Shared, so it takes the provider explicitly. Any failure is swallowed,
-    ''' including a NULL output that CStr cannot convert. The ByRef arguments then keep whatever
-    ''' they held before the failing step.
+    ''' This method is Shared, so it takes the provider explicitly. Any failure is passed on to the
+    ''' caller, including a NULL output that CStr cannot convert. The ByRef arguments then keep
+    ''' whatever they held before the failing step.
     ''' </summary>
     Public Shared Sub GetDocumentPermissionsForFixedStore(provider As Provider, documentId As Integer, ByRef userIdList As String, ByRef userIdListToBan As String)
       Dim connection As New SqlConnection(provider.ConnectionString)
@@ -214,6 +214,7 @@ Namespace Model.Providers.Database
         userIdList = CStr(command.Parameters("@UserIdList").Value)
         userIdListToBan = CStr(command.Parameters("@UserIdListToBan").Value)
       Catch ex As Exception
+        Throw
       Finally
         connection.Close()
       End Try
@@ -371,9 +372,12 @@ Namespace Model.Providers.Database
       command.Parameters.Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.UserId
       command.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
       command.CommandType = CommandType.StoredProcedure
-      connection.Open()
-      command.ExecuteNonQuery()
-      connection.Close()
+      Try
+        connection.Open()
+        command.ExecuteNonQuery()
+      Finally
+        connection.Close()
+      End Try
       ' The procedure's return code is converted to Boolean: any nonzero value gives True and 0
       ' gives False.
       Return CType(command.Parameters("@ReturnId").Value, Boolean)
