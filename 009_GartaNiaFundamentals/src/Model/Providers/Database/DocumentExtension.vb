@@ -67,8 +67,20 @@ Namespace Model.Providers.Database
 			Dim cmd As New SQLCommand("DocumentExtension_LoadAll", cn)
 			cmd.CommandType = CommandType.StoredProcedure
 			cn.Open()
-			Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				cn.Close()
+				Throw
+			End Try
 
+		End Function
+
+		Private Function LoadExcludeFromMRU(ByVal documentExtensionId As Integer) As Boolean
+			For Each item As GartaNia.Fundamentals.Model.DocumentExtension In LoadAll()
+				If item.DocumentExtensionId = documentExtensionId Then Return item.ExcludeFromMRU
+			Next
+			Return False
 		End Function
 
 		''' <summary>
@@ -99,6 +111,7 @@ Namespace Model.Providers.Database
 				If dr IsNot Nothing Then dr.Close()
 			End Try
 
+			ObjectData.ExcludeFromMRU = LoadExcludeFromMRU(ObjectData.DocumentExtensionId)
 			Return ObjectData
 		End Function
 
@@ -109,7 +122,12 @@ Namespace Model.Providers.Database
 			}
 			cmd.Parameters.Add("@DocumentExtensionId", SqlDbType.Int).Value = documentExtensionId
 			cn.Open()
-			Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				cn.Close()
+				Throw
+			End Try
 		End Function
 
 		''' <summary>
@@ -141,6 +159,7 @@ Namespace Model.Providers.Database
 				If dr IsNot Nothing Then dr.Close()
 			End Try
 
+			documentExtension.ExcludeFromMRU = LoadExcludeFromMRU(documentExtension.DocumentExtensionId)
 			Return documentExtension
 		End Function
 
@@ -152,7 +171,12 @@ Namespace Model.Providers.Database
 			' SqlClient cuts longer strings to the declared 100 characters instead of failing.
 			cmd.Parameters.Add("@Extension", SqlDbType.NVarChar, 100).Value = extension
 			cn.Open()
-			Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				cn.Close()
+				Throw
+			End Try
 		End Function
 
 		''' <summary>
