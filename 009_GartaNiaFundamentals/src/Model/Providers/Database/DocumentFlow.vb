@@ -85,7 +85,12 @@ Namespace Model.Providers.Database
             cmd.Parameters.Add("@Id", SqlDbType.Int).Value = Id
             cmd.CommandType = CommandType.StoredProcedure
             conn.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
         End Function
         Private Function DocumentFlowLoadByNotificationId_DR(notificationId As Integer) As SqlClient.SqlDataReader
             Dim conn As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
@@ -93,7 +98,12 @@ Namespace Model.Providers.Database
             cmd.Parameters.Add("@NotificationId", SqlDbType.Int).Value = notificationId
             cmd.CommandType = CommandType.StoredProcedure
             conn.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
         End Function
         ''' <summary>
         ''' Fills the flow and then loads its actions with a separate call while the outer reader is
@@ -147,9 +157,12 @@ Namespace Model.Providers.Database
             Dim cmd As New SqlClient.SqlCommand("DocumentFlow_Delete", conn)
             cmd.Parameters.Add("@DocumentFlowId", SqlDbType.Int).Value = documentFlowId
             cmd.CommandType = CommandType.StoredProcedure
-            conn.Open()
-            cmd.ExecuteNonQuery()
-            conn.Close()
+            Try
+                conn.Open()
+                cmd.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
         End Sub
 
         Public Overrides Sub MarkDocumentVersionsAsApproved(documentFlowId As Integer)
@@ -157,9 +170,12 @@ Namespace Model.Providers.Database
             Dim cmd As New SqlClient.SqlCommand("DocumentFlow_MarkDocumentVersionsAsApproved", conn)
             cmd.Parameters.Add("@DocumentFlowId", SqlDbType.Int).Value = documentFlowId
             cmd.CommandType = CommandType.StoredProcedure
-            conn.Open()
-            cmd.ExecuteNonQuery()
-            conn.Close()
+            Try
+                conn.Open()
+                cmd.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
         End Sub
 
         ''' <summary>
@@ -286,7 +302,12 @@ Namespace Model.Providers.Database
             cmd.Parameters.Add("@UserId", SqlDbType.Int).Value = userId
             cmd.CommandType = CommandType.StoredProcedure
             conn.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -377,7 +398,12 @@ Namespace Model.Providers.Database
             Dim cmd As New SqlClient.SqlCommand("DocumentFlow_LoadUnsendedNotification", conn)
             cmd.CommandType = CommandType.StoredProcedure
             conn.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
         End Function
 #End Region
 
