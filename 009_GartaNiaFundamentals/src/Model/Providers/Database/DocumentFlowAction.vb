@@ -360,8 +360,8 @@ Namespace Model.Providers.Database
     End Function
 
     ''' <summary>
-    ''' Unlike the other loaders, this one catches every exception; a failed read returns whatever
-    ''' rows were added before the failure.
+    ''' Like the other loaders, a failed read passes its exception on to the caller after the
+    ''' reader is closed.
     ''' </summary>
     Public Overrides Function LoadByDocumentFlowId(documentFlowId As Integer, recordsForMainDocumentOnly As Boolean) As GartaNiaObjectList(Of Model.DocumentFlowAction)
       Dim dr As DocumentFlowActionLoad = Nothing
@@ -375,7 +375,7 @@ Namespace Model.Providers.Database
           returnList.Add(obj)
         Loop
       Catch ex As Exception
-
+        Throw
       Finally
         If Not dr Is Nothing Then dr.Close()
       End Try
@@ -443,7 +443,13 @@ Namespace Model.Providers.Database
       SqlConnection.Open()
       ' Ownership of the open connection passes to the returned reader. The caller must close the
       ' reader, or the connection stays open.
-      Dim DataReader As SqlClient.SqlDataReader = SqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Dim DataReader As SqlClient.SqlDataReader
+      Try
+        DataReader = SqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        SqlConnection.Close()
+        Throw
+      End Try
 
       Return DataReader
     End Function
@@ -458,7 +464,13 @@ Namespace Model.Providers.Database
       SqlCommand.CommandType = CommandType.StoredProcedure
 
       SqlConnection.Open()
-      Dim DataReader As SqlClient.SqlDataReader = SqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Dim DataReader As SqlClient.SqlDataReader
+      Try
+        DataReader = SqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        SqlConnection.Close()
+        Throw
+      End Try
 
       Return DataReader
     End Function
@@ -475,7 +487,13 @@ Namespace Model.Providers.Database
       SqlCommand.CommandType = CommandType.StoredProcedure
 
       SqlConnection.Open()
-      Dim DataReader As SqlClient.SqlDataReader = SqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Dim DataReader As SqlClient.SqlDataReader
+      Try
+        DataReader = SqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        SqlConnection.Close()
+        Throw
+      End Try
 
       Return DataReader
     End Function
@@ -492,7 +510,13 @@ Namespace Model.Providers.Database
       SqlCommand.CommandType = CommandType.StoredProcedure
 
       SqlConnection.Open()
-      Dim DataReader As SqlClient.SqlDataReader = SqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Dim DataReader As SqlClient.SqlDataReader
+      Try
+        DataReader = SqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        SqlConnection.Close()
+        Throw
+      End Try
 
       Return DataReader
     End Function
@@ -508,13 +532,19 @@ Namespace Model.Providers.Database
       SqlCommand.CommandType = CommandType.StoredProcedure
 
       SqlConnection.Open()
-      Dim DataReader As SqlClient.SqlDataReader = SqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Dim DataReader As SqlClient.SqlDataReader
+      Try
+        DataReader = SqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        SqlConnection.Close()
+        Throw
+      End Try
 
       Return DataReader
     End Function
 
     ''' <summary>
-    ''' Like LoadByDocumentFlowId, this swallows exceptions and may return an empty or partial list.
+    ''' Like LoadByDocumentFlowId, a failed read passes its exception on to the caller.
     ''' </summary>
     Public Overrides Function LoadByListDocumentFlowIds(documentFlowIds As String) As GartaNiaObjectList(Of Model.DocumentFlowAction)
       Dim dr As DocumentFlowActionLoad = Nothing
@@ -528,7 +558,7 @@ Namespace Model.Providers.Database
           returnList.Add(obj)
         Loop
       Catch ex As Exception
-
+        Throw
       Finally
         If Not dr Is Nothing Then dr.Close()
       End Try
@@ -547,7 +577,13 @@ Namespace Model.Providers.Database
       SqlCommand.CommandType = CommandType.StoredProcedure
 
       SqlConnection.Open()
-      Dim DataReader As SqlClient.SqlDataReader = SqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Dim DataReader As SqlClient.SqlDataReader
+      Try
+        DataReader = SqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        SqlConnection.Close()
+        Throw
+      End Try
 
       Return DataReader
     End Function
@@ -585,7 +621,13 @@ Namespace Model.Providers.Database
       SqlCommand.CommandType = CommandType.StoredProcedure
 
       SqlConnection.Open()
-      Dim DataReader As SqlClient.SqlDataReader = SqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Dim DataReader As SqlClient.SqlDataReader
+      Try
+        DataReader = SqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        SqlConnection.Close()
+        Throw
+      End Try
 
       Return DataReader
     End Function
