@@ -106,9 +106,14 @@ Namespace Model.Providers.Database
 			cmd.Parameters.Add("@UserId", SqlDbType.NVarChar, 30).Value = DatabaseProvider.UserId
 
 			cmd.CommandType = CommandType.StoredProcedure
-			conn.Open()
+			Try
+				conn.Open()
 
-			Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+				Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				conn.Dispose()
+				Throw
+			End Try
 		End Function
 
 		Private Function DocumentFlowFolder_LoadFolders_DR() As SqlClient.SqlDataReader
@@ -118,9 +123,14 @@ Namespace Model.Providers.Database
 			cmd.Parameters.Add("@UserId", SqlDbType.NVarChar, 30).Value = DatabaseProvider.UserId
 
 			cmd.CommandType = CommandType.StoredProcedure
-			conn.Open()
+			Try
+				conn.Open()
 
-			Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+				Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				conn.Dispose()
+				Throw
+			End Try
 		End Function
 
 #End Region
