@@ -87,7 +87,12 @@ Namespace Model.Providers.Database
 			' The connection stays open after this returns. CommandBehavior.CloseConnection ties
 			' it to the reader, so the caller must close the reader or the connection is never
 			' released.
-			Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				cn.Close()
+				Throw
+			End Try
 		End Function
 
 #End Region
@@ -107,9 +112,12 @@ Namespace Model.Providers.Database
 			Dim cm As New SqlCommand("DocumentFlowPredefinedActor_Delete", cn)
 			cm.Parameters.Add("@PredefinedActorId", SqlDbType.Int).Value = predefinedActorId
 			cm.CommandType = CommandType.StoredProcedure
-			cn.Open()
-			cm.ExecuteNonQuery()
-			cn.Close()
+			Try
+				cn.Open()
+				cm.ExecuteNonQuery()
+			Finally
+				cn.Close()
+			End Try
 
 		End Sub
 
