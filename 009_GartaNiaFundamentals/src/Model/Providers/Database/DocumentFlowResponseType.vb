@@ -52,9 +52,12 @@ Namespace Model.Providers.Database
 			Dim cm As New SqlCommand("DocumentFlowResponseType_DeleteByDocumentFlowTypeId", cn)
 			cm.Parameters.Add("@DocumentFlowTypeId", SqlDbType.Int).Value = documentFlowTypeId
 			cm.CommandType = CommandType.StoredProcedure
-			cn.Open()
-			cm.ExecuteNonQuery()
-			cn.Close()
+			Try
+				cn.Open()
+				cm.ExecuteNonQuery()
+			Finally
+				cn.Close()
+			End Try
 		End Sub
 
 		''' <summary>
@@ -96,9 +99,14 @@ Namespace Model.Providers.Database
 			cm.Parameters.Add("@DocumentFlowTypeId", SqlDbType.Int).Value = documentFlowTypeId
 			cm.CommandType = CommandType.StoredProcedure
 			cn.Open()
-			' The connection closes only when the reader closes, because of
+			' The connection closes when the reader closes, because of
 			' CommandBehavior.CloseConnection; the caller must close the reader.
-			Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				cn.Close()
+				Throw
+			End Try
 		End Function
 
 #End Region
@@ -134,7 +142,12 @@ Namespace Model.Providers.Database
 			Dim cm As New SqlCommand("DocumentFlowResponseType_GetAll", cn)
 			cm.CommandType = CommandType.StoredProcedure
 			cn.Open()
-			Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				cn.Close()
+				Throw
+			End Try
 		End Function
 
 #End Region
@@ -154,9 +167,12 @@ Namespace Model.Providers.Database
 			Dim cm As New SqlCommand("DocumentFlowResponseType_Delete", cn)
 			cm.Parameters.Add("@ResponseId", SqlDbType.Int).Value = responseId
 			cm.CommandType = CommandType.StoredProcedure
-			cn.Open()
-			cm.ExecuteNonQuery()
-			cn.Close()
+			Try
+				cn.Open()
+				cm.ExecuteNonQuery()
+			Finally
+				cn.Close()
+			End Try
 
 		End Sub
 
