@@ -70,9 +70,14 @@ Namespace Model.Providers.Database
       Dbcmd.CommandType = CommandType.StoredProcedure
 
       Dbcnn.Open()
-      ' CloseConnection ties the connection's lifetime to the reader. Nothing else here closes the
-      ' connection.
-      Return Dbcmd.ExecuteReader(CommandBehavior.CloseConnection)
+      ' CloseConnection ties the connection's lifetime to the reader. Only a failed call closes it
+      ' here.
+      Try
+        Return Dbcmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        Dbcnn.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
@@ -176,7 +181,12 @@ Namespace Model.Providers.Database
       Dbcmd.CommandType = CommandType.StoredProcedure
 
       Dbcnn.Open()
-      Return Dbcmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return Dbcmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        Dbcnn.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
@@ -205,9 +215,9 @@ Namespace Model.Providers.Database
       Dim Dbcnn As New SqlConnection(Me.DatabaseProvider.ConnectionString)
       Dim Dbcmd As New SqlCommand("DocumentFlowType_Delete", Dbcnn)
 
-      ' When CanBeDeleted reports True, ObjectIsUsed is thrown before any connection is opened,
+      ' When CanBeDeleted reports False, ObjectIsUsed is thrown before any connection is opened,
       ' and nothing is deleted.
-      If CanBeDeleted(documentFlowTypeId) = True Then
+      If CanBeDeleted(documentFlowTypeId) = False Then
         Throw New ObjectIsUsed()
       End If
 
@@ -215,8 +225,11 @@ Namespace Model.Providers.Database
 
       Dbcmd.CommandType = CommandType.StoredProcedure
       Dbcnn.Open()
-      Dbcmd.ExecuteNonQuery()
-      Dbcnn.Close()
+      Try
+        Dbcmd.ExecuteNonQuery()
+      Finally
+        Dbcnn.Close()
+      End Try
     End Sub
 
     ''' <summary>
@@ -292,8 +305,11 @@ Namespace Model.Providers.Database
 
       Dbcmd.CommandType = CommandType.StoredProcedure
       Dbcnn.Open()
-      Dbcmd.ExecuteNonQuery()
-      Dbcnn.Close()
+      Try
+        Dbcmd.ExecuteNonQuery()
+      Finally
+        Dbcnn.Close()
+      End Try
 
       ' ReturnValue parameters stay readable after Close, so the order of Close and this read does
       ' not matter.
@@ -317,8 +333,11 @@ Namespace Model.Providers.Database
 
       Dbcmd.CommandType = CommandType.StoredProcedure
       Dbcnn.Open()
-      Dbcmd.ExecuteNonQuery()
-      Dbcnn.Close()
+      Try
+        Dbcmd.ExecuteNonQuery()
+      Finally
+        Dbcnn.Close()
+      End Try
 
       ReturnResult = CBool(Dbcmd.Parameters.Item("@ReturnResult").Value)
 
