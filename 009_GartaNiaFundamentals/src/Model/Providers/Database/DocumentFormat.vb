@@ -83,7 +83,12 @@ Public Class DocumentFormat
         cmd.CommandType = CommandType.StoredProcedure
 
         cn.Open()
-        Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            cn.Close()
+            Throw
+        End Try
     End Function
     ''' <summary>
     ''' Also wraps the reader for DocumentFormat_LoadById, so both procedures must return these same
@@ -200,7 +205,12 @@ Public Class DocumentFormat
         cmd.Parameters.Add("@DocumentFormatId", SqlDbType.Int).Value = documentFormatId
 
         cn.Open()
-        Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            cn.Close()
+            Throw
+        End Try
     End Function
 
     ''' <summary>
