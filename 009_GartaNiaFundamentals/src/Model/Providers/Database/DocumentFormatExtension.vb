@@ -58,7 +58,7 @@ Public Class DocumentFormatExtension
     ''' empty new list removes every link.
     ''' </summary>
     Public Overrides Sub SaveListByFormat(ByVal documentFormatId As Integer, ByVal documentFormatExtensionList As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of GartaNia.Fundamentals.Model.DocumentFormatExtension))
-        Dim oldExtensionList As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of GartaNia.Fundamentals.Model.DocumentFormatExtension)
+        Dim oldExtensionList As New GartaNia.Fundamentals.Model.GartaNiaObjectList(Of GartaNia.Fundamentals.Model.DocumentFormatExtension)
 
         Dim allExtensionsList = GartaNia.Fundamentals.Model.DocumentExtension.LoadAll(DatabaseProvider)
         Dim df = DatabaseProvider.DocumentFormat.LoadById(documentFormatId)
@@ -174,7 +174,12 @@ Public Class DocumentFormatExtension
         cmd.CommandType = CommandType.StoredProcedure
 
         cn.Open()
-        Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            cn.Close()
+            Throw
+        End Try
     End Function
     Private Class DocumentFormatExtensionLoadByFormat
         Inherits Database.Provider.StoredProcedureWrapperBase
