@@ -40,9 +40,12 @@ Namespace Model.Providers.Database
       comm.Parameters.Add("@UserId", SqlDbType.Int).Value = Me.DatabaseProvider.UserId
       comm.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
       comm.CommandType = CommandType.StoredProcedure
-      conn.Open()
-      comm.ExecuteNonQuery()
-      conn.Close()
+      Try
+        conn.Open()
+        comm.ExecuteNonQuery()
+      Finally
+        conn.Close()
+      End Try
       ' The return-value parameter is filled only after ExecuteNonQuery has finished, so it is
       ' read last; it holds the integer from the procedure's RETURN statement, whatever name the
       ' parameter has.
@@ -55,9 +58,12 @@ Namespace Model.Providers.Database
       comm.Parameters.Add("@ShortCutId", SqlDbType.Int).Value = documentShortCutId
       comm.Parameters.Add("@UserId", SqlDbType.Int).Value = Me.DatabaseProvider.UserId
       comm.CommandType = CommandType.StoredProcedure
-      conn.Open()
-      comm.ExecuteNonQuery()
-      conn.Close()
+      Try
+        conn.Open()
+        comm.ExecuteNonQuery()
+      Finally
+        conn.Close()
+      End Try
     End Sub
 
     ''' <summary>
@@ -95,7 +101,12 @@ Namespace Model.Providers.Database
       conn.Open()
       ' With CloseConnection the connection stays open until the returned reader is closed, so
       ' every caller must close the reader, as LoadById does in its Finally block.
-      Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        conn.Close()
+        Throw
+      End Try
     End Function
 
     Private Class GetShortCutById
@@ -241,7 +252,12 @@ Namespace Model.Providers.Database
       comm.Parameters.Add("@IdList", SqlDbType.NVarChar).Value = idList
       comm.CommandType = CommandType.StoredProcedure
       conn.Open()
-      Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        conn.Close()
+        Throw
+      End Try
     End Function
 
     Private Class DocumentShortcut_LoadListFromListId
@@ -337,7 +353,12 @@ Namespace Model.Providers.Database
       comm.Parameters.Add("@ParentNodeType", SqlDbType.Int).Value = CInt(parentNodeType)
       comm.CommandType = CommandType.StoredProcedure
       conn.Open()
-      Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        conn.Close()
+        Throw
+      End Try
     End Function
 
     Private Class DocumentShortcut_LoadByParent
