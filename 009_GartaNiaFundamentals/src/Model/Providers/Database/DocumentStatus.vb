@@ -62,8 +62,11 @@ Namespace Model.Providers.Database
       command.CommandType = CommandType.StoredProcedure
 
       connection.Open()
-      command.ExecuteNonQuery()
-      connection.Close()
+      Try
+        command.ExecuteNonQuery()
+      Finally
+        connection.Close()
+      End Try
     End Sub
 
     ''' <summary>
@@ -208,7 +211,12 @@ Namespace Model.Providers.Database
       Dim command As New SqlClient.SqlCommand("DocumentStatus_LoadAll", connection)
       command.CommandType = CommandType.StoredProcedure
       connection.Open()
-      Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        connection.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
@@ -221,7 +229,12 @@ Namespace Model.Providers.Database
       command.Parameters.Add("@DocumentStatusId", SqlDbType.Int).Value = documentStatusId
       command.CommandType = CommandType.StoredProcedure
       connection.Open()
-      Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        connection.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
@@ -318,7 +331,12 @@ Namespace Model.Providers.Database
       command.Parameters.Add("@DocumentTypeId", SqlDbType.Int).Value = DocumentTypeId
       command.CommandType = CommandType.StoredProcedure
       connection.Open()
-      Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        connection.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
@@ -427,7 +445,12 @@ Namespace Model.Providers.Database
       command.Parameters.Add("@DocumentFlowTypeId", SqlDbType.Int).Value = DocumentFlowTypeId
       command.CommandType = CommandType.StoredProcedure
       connection.Open()
-      Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        connection.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
