@@ -102,6 +102,7 @@ Namespace Model.Providers.Database
         command.CommandType = CommandType.StoredProcedure
         connection.Open()
         command.ExecuteNonQuery()
+        documentStatusProperty.DocumentStatusPropertyId = CInt(command.Parameters("@ReturnId").Value)
       Finally
         connection.Close()
       End Try
@@ -118,7 +119,12 @@ Namespace Model.Providers.Database
       command.Parameters.Add("@DocumentStatusPropertyId", SqlDbType.Int).Value = documentStatusPropertyId
       command.CommandType = CommandType.StoredProcedure
       connection.Open()
-      Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        connection.Close()
+        Throw
+      End Try
     End Function
 
 
@@ -127,7 +133,12 @@ Namespace Model.Providers.Database
       Dim command As New SqlClient.SqlCommand("DocumentStatusProperty_LoadAll", connection)
       command.CommandType = CommandType.StoredProcedure
       connection.Open()
-      Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        connection.Close()
+        Throw
+      End Try
     End Function
 
 
