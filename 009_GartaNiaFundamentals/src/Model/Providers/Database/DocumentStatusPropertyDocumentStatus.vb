@@ -331,7 +331,12 @@ Namespace Model.Providers.Database
 			cm.CommandType = CommandType.StoredProcedure
 
 			cn.Open()
-			Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				cn.Close()
+				Throw
+			End Try
 
 		End Function
 
@@ -344,7 +349,12 @@ Namespace Model.Providers.Database
 			cm.CommandType = CommandType.StoredProcedure
 
 			cn.Open()
-			Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				cn.Close()
+				Throw
+			End Try
 
 		End Function
 
@@ -416,7 +426,12 @@ Namespace Model.Providers.Database
 			cm.CommandType = CommandType.StoredProcedure
 
 			cn.Open()
-			Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				cn.Close()
+				Throw
+			End Try
 
 		End Function
 
