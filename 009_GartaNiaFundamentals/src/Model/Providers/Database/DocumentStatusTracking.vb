@@ -103,8 +103,14 @@ Namespace Model.Providers.Database
 			cm.Parameters.Add("@DocumentId", SqlDbType.Int).Value = documentId
 			cm.CommandType = CommandType.StoredProcedure
 
-			cn.Open()
-			Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				cn.Open()
+				Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				cm.Dispose()
+				cn.Dispose()
+				Throw
+			End Try
 
 		End Function
 
