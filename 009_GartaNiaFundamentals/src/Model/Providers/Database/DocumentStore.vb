@@ -79,13 +79,16 @@ Namespace Model.Providers.Database
       ' value would not bind.
       command.CommandType = System.Data.CommandType.StoredProcedure
 
-      connection.Open()
-      command.ExecuteNonQuery()
-      connection.Close()
+      Try
+        connection.Open()
+        command.ExecuteNonQuery()
+      Finally
+        connection.Close()
+        connection.Dispose()
+      End Try
       ' The return value parameter is filled once ExecuteNonQuery completes, so it can be read
       ' after the connection is closed. CBool maps 0 to False and any other value to True.
       result = CBool(command.Parameters("@ReturnId").Value)
-      connection.Dispose()
       Return result
 
     End Function
@@ -106,11 +109,14 @@ Namespace Model.Providers.Database
       command.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = System.Data.ParameterDirection.ReturnValue
       command.CommandType = System.Data.CommandType.StoredProcedure
 
-      connection.Open()
-      command.ExecuteNonQuery()
-      connection.Close()
+      Try
+        connection.Open()
+        command.ExecuteNonQuery()
+      Finally
+        connection.Close()
+        connection.Dispose()
+      End Try
       result = CBool(command.Parameters("@ReturnId").Value)
-      connection.Dispose()
       Return result
 
     End Function
@@ -123,9 +129,12 @@ Namespace Model.Providers.Database
       command.Parameters.Add("@Id", SqlDbType.Int).Value = id
       command.CommandType = System.Data.CommandType.StoredProcedure
 
-      connection.Open()
-      command.ExecuteNonQuery()
-      connection.Close()
+      Try
+        connection.Open()
+        command.ExecuteNonQuery()
+      Finally
+        connection.Close()
+      End Try
 
     End Sub
 
@@ -325,7 +334,12 @@ Namespace Model.Providers.Database
 
       'Execute command
       'Close connection after read whole recordset
-      Return readerCommand.ExecuteReader(System.Data.CommandBehavior.CloseConnection)
+      Try
+        Return readerCommand.ExecuteReader(System.Data.CommandBehavior.CloseConnection)
+      Catch
+        readerConnector.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
@@ -344,7 +358,12 @@ Namespace Model.Providers.Database
 
       'Execute command
       'Close connection after read whole recordset
-      Return readerCommand.ExecuteReader(System.Data.CommandBehavior.CloseConnection)
+      Try
+        Return readerCommand.ExecuteReader(System.Data.CommandBehavior.CloseConnection)
+      Catch
+        readerConnector.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
@@ -363,7 +382,12 @@ Namespace Model.Providers.Database
 
       'Execute command
       'Close connection after read whole recordset
-      Return readerCommand.ExecuteReader(System.Data.CommandBehavior.CloseConnection)
+      Try
+        Return readerCommand.ExecuteReader(System.Data.CommandBehavior.CloseConnection)
+      Catch
+        readerConnector.Close()
+        Throw
+      End Try
     End Function
 
 
