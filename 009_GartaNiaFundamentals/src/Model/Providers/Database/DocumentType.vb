@@ -128,7 +128,12 @@ Namespace Model.Providers.Database
             ' reader also closes the connection. Nothing else holds the connection or command, so
             ' the caller must close the returned reader, here through the wrapper's Close in a
             ' Finally block, or the connection stays open.
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                con.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -196,6 +201,7 @@ Namespace Model.Providers.Database
                 _IsDocumentDirectionMandatory = GartaNiaDB.SQLDataReader.GetOrdinal("IsDocumentDirectionMandatory")
                 _DocumentTypeUsage = GartaNiaDB.SQLDataReader.GetOrdinal("DocumentTypeUsage")
                 _CheckInDesignId = GartaNiaDB.SQLDataReader.GetOrdinal("CheckInDesignId")
+                _DocumentTypeAccessibility = GartaNiaDB.SQLDataReader.GetOrdinal("DocumentTypeAccessibility")
                 _SigningMesssageId = GartaNiaDB.SQLDataReader.GetOrdinal("SigningMessageId")
 
             End Sub
@@ -397,7 +403,12 @@ Namespace Model.Providers.Database
             cmd.Parameters.Add("@DocumentFlowTypeId", SqlDbType.Int).Value = DocumentFlowTypeId
             cmd.CommandType = CommandType.StoredProcedure
             con.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                con.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -508,7 +519,12 @@ Namespace Model.Providers.Database
             cmd.Parameters.Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.UserId
             cmd.CommandType = CommandType.StoredProcedure
             con.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                con.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -816,7 +832,12 @@ Namespace Model.Providers.Database
 
             cmd.CommandType = CommandType.StoredProcedure
             con.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                con.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -1042,7 +1063,12 @@ Namespace Model.Providers.Database
             cmd.Parameters.Add("@UserId", SqlDbType.Int).Value = Provider.CurrentUser.UserId
             cmd.CommandType = CommandType.StoredProcedure
             con.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                con.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -1147,7 +1173,12 @@ Namespace Model.Providers.Database
             cmd.Parameters.Add("@UserId", SqlDbType.Int).Value = Provider.CurrentUser.UserId
             cmd.CommandType = CommandType.StoredProcedure
             con.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                con.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -1241,9 +1272,12 @@ Namespace Model.Providers.Database
             command.Parameters.Add("@Id",
                             SqlDbType.Int).Value = id
             command.CommandType = CommandType.StoredProcedure
-            conn.Open()
-            command.ExecuteNonQuery()
-            conn.Close()
+            Try
+                conn.Open()
+                command.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
         End Sub
 #End Region
 
@@ -1343,9 +1377,12 @@ Namespace Model.Providers.Database
             command.Parameters.Add("@name", SqlDbType.NVarChar, 255).Value = name
             command.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
             command.CommandType = CommandType.StoredProcedure
-            conn.Open()
-            command.ExecuteNonQuery()
-            conn.Close()
+            Try
+                conn.Open()
+                command.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
             ' Any nonzero return value becomes True. What True signifies is decided by
             ' DocumentType_CheckName. The value can be read after Close because it stays on the
             ' command.
@@ -1420,7 +1457,12 @@ Namespace Model.Providers.Database
             cmd.Parameters.Add("@UserId", SqlDbType.Int).Value = Provider.CurrentUser.UserId
             cmd.CommandType = CommandType.StoredProcedure
             con.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                con.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -1605,7 +1647,12 @@ Namespace Model.Providers.Database
             Dim cmd As New SqlCommand("DocumentType_LoadForAgenda", con)
             cmd.CommandType = CommandType.StoredProcedure
             con.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                con.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -1872,7 +1919,12 @@ Namespace Model.Providers.Database
             cmd.Parameters.Add("@CheckPermissions", SqlDbType.Bit).Value = checkPermissions
             cmd.CommandType = CommandType.StoredProcedure
             con.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                con.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
