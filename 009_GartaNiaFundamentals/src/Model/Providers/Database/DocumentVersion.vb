@@ -349,7 +349,12 @@ Namespace Model.Providers.Database
             conn.Open()
             ' Without CommandBehavior.CloseConnection, closing the reader would leave this
             ' connection open, because nothing else here keeps a reference to conn.
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
         End Function
 #End Region
 
@@ -398,9 +403,12 @@ Namespace Model.Providers.Database
             cmd.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
             cmd.CommandType = CommandType.StoredProcedure
 
-            conn.Open()
-            cmd.ExecuteNonQuery()
-            conn.Close()
+            Try
+                conn.Open()
+                cmd.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
             'return 1 if successful
             Dim result As Boolean = CBool(cmd.Parameters("@ReturnId").Value)
             conn.Dispose()
@@ -752,7 +760,12 @@ Namespace Model.Providers.Database
             cmd.CommandType = CommandType.StoredProcedure
 
             conn.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
         End Function
 #End Region
 
@@ -1060,7 +1073,12 @@ Namespace Model.Providers.Database
             cmd.CommandType = CommandType.StoredProcedure
 
             conn.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
         End Function
 #End Region
 
@@ -1368,7 +1386,12 @@ Namespace Model.Providers.Database
             cmd.CommandType = CommandType.StoredProcedure
 
             conn.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
         End Function
 #End Region
 
@@ -1704,7 +1727,12 @@ Namespace Model.Providers.Database
             cmd.CommandType = CommandType.StoredProcedure
 
             conn.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
         End Function
 #End Region
 
@@ -1746,7 +1774,12 @@ Namespace Model.Providers.Database
             cmd.CommandType = CommandType.StoredProcedure
 
             conn.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
         End Function
 
         Private Sub FillProperties(ObjectData As Model.DocumentVersionForDocumentDataMove, dr As DocumentVersionLoadAllForDocumentDataMove)
@@ -1819,8 +1852,8 @@ Namespace Model.Providers.Database
 #Region "UpdateDocumentData()"
         ''' <summary>
         ''' The ids travel as one comma-separated string, so versions 12, 15 and 40 go as
-        ''' "12,15,40"; splitting it is left to the stored procedure. Every exception is swallowed,
-        ''' including a failed connection, so the caller gets no signal whether the update happened.
+        ''' "12,15,40"; splitting it is left to the stored procedure. Every exception, including a
+        ''' failed connection, is passed on to the caller once the connection is closed.
         ''' </summary>
         Public Overrides Sub UpdateDocumentData(idListDividedByComma As String)
             Dim conn As New SqlConnection(DatabaseProvider.ConnectionString)
@@ -1835,7 +1868,7 @@ Namespace Model.Providers.Database
                 conn.Open()
                 cmd.ExecuteNonQuery()
             Catch ex As Exception
-                'Ignore
+                Throw
             Finally
                 conn.Close()
             End Try
@@ -1855,9 +1888,12 @@ Namespace Model.Providers.Database
             cmd.Parameters.Add("@QueueEntryId", SqlDbType.Int).Value = queueEntryId
             cmd.CommandType = CommandType.StoredProcedure
 
-            conn.Open()
-            cmd.ExecuteNonQuery()
-            conn.Close()
+            Try
+                conn.Open()
+                cmd.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
         End Sub
 #End Region
 
@@ -1886,11 +1922,14 @@ Namespace Model.Providers.Database
 
             cmd.CommandType = CommandType.StoredProcedure
 
-            conn.Open()
-            cmd.ExecuteNonQuery()
-            ' Output parameter values remain on cmd after Close, which is why they are read only
-            ' after the connection is released.
-            conn.Close()
+            Try
+                conn.Open()
+                cmd.ExecuteNonQuery()
+            Finally
+                ' Output parameter values remain on cmd after Close, which is why they are read only
+                ' after the connection is released.
+                conn.Close()
+            End Try
 
             Dim major As Object = cmd.Parameters("@MajorVersion").Value
             Dim minor As Object = cmd.Parameters("@MinorVersion").Value
@@ -1923,9 +1962,12 @@ Namespace Model.Providers.Database
             cmd.Parameters.Add("@size", SqlDbType.BigInt).Value = size
             cmd.CommandType = CommandType.StoredProcedure
 
-            conn.Open()
-            cmd.ExecuteNonQuery()
-            conn.Close()
+            Try
+                conn.Open()
+                cmd.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
         End Sub
 #End Region
 
@@ -2032,9 +2074,12 @@ Namespace Model.Providers.Database
             cmd.Parameters.Add("@RefDocumentId", SqlDbType.Int).Value = documentId
             cmd.CommandType = CommandType.StoredProcedure
 
-            conn.Open()
-            cmd.ExecuteNonQuery()
-            conn.Close()
+            Try
+                conn.Open()
+                cmd.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
         End Sub
 #End Region
 
@@ -2142,7 +2187,12 @@ Namespace Model.Providers.Database
             cmd.CommandType = CommandType.StoredProcedure
 
             conn.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
