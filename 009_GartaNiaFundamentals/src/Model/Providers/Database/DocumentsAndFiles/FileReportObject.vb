@@ -163,7 +163,12 @@ Namespace Model.Providers.Database.DocumentsAndFiles
             cn.Open()
             ' CommandBehavior.CloseConnection ties cn to the reader: closing the returned reader
             ' also closes the connection, so the caller must close it.
-            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Dispose()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -363,7 +368,12 @@ Namespace Model.Providers.Database.DocumentsAndFiles
             cm.Parameters.Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.UserId
             cm.CommandType = CommandType.StoredProcedure
             cn.Open()
-            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Dispose()
+                Throw
+            End Try
         End Function
         Private Class LoadTasksDR
             Inherits Database.Provider.StoredProcedureWrapperBase
@@ -552,7 +562,12 @@ Namespace Model.Providers.Database.DocumentsAndFiles
             cm.Parameters.Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.UserId
             cm.CommandType = CommandType.StoredProcedure
             cn.Open()
-            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Dispose()
+                Throw
+            End Try
         End Function
 
         Private Class LoadFileFolderNotesDR
@@ -710,7 +725,12 @@ Namespace Model.Providers.Database.DocumentsAndFiles
             cm.Parameters.Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.UserId
             cm.CommandType = CommandType.StoredProcedure
             cn.Open()
-            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Dispose()
+                Throw
+            End Try
         End Function
         Private Class LoadDocumentNotesDR
             Inherits Database.Provider.StoredProcedureWrapperBase
@@ -908,7 +928,12 @@ Namespace Model.Providers.Database.DocumentsAndFiles
             cm.Parameters.Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.UserId
             cm.CommandType = CommandType.StoredProcedure
             cn.Open()
-            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Dispose()
+                Throw
+            End Try
         End Function
 
         Private Class LoadStructureDR
@@ -1023,7 +1048,9 @@ Namespace Model.Providers.Database.DocumentsAndFiles
                     ' The editor id is stored as the user's display name.
                     .ObjectLastEditedBy = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.Document_LastEditedBy, "").DisplayName
                     .ObjectType = dr.Document_DocumentType
-                    .FileTypes.Add(dr.Document_DocumentFormat)
+                    If Not String.IsNullOrEmpty(dr.Document_DocumentFormat) Then
+                        .FileTypes.Add(dr.Document_DocumentFormat)
+                    End If
                     .ObjectDescription = dr.Document_Description
                     .Path = dr.Path.Replace("\\", "\").Replace("\", "/")
                 End With
@@ -1040,7 +1067,12 @@ Namespace Model.Providers.Database.DocumentsAndFiles
             cm.Parameters.Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.UserId
             cm.CommandType = CommandType.StoredProcedure
             cn.Open()
-            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Dispose()
+                Throw
+            End Try
         End Function
 
         Private Class LoadDocumentsDR
