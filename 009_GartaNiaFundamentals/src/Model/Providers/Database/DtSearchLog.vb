@@ -110,7 +110,12 @@ Public Class DtSearchLog
     cm.CommandType = CommandType.StoredProcedure
     cn.Open()
     ' Closing the reader closes cn, so LoadByObject must close dr in its Finally block.
-    Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+    Try
+      Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+    Catch
+      cn.Close()
+      Throw
+    End Try
   End Function
 
   Private Class DtSearchLogLoadByObject
