@@ -26,9 +26,11 @@ Namespace Model.Providers.Database
       Public Overrides Function LoadAll() As GartaNiaObjectList(Of Model.DtSearch.DtSearchQueryValidationRule)
          Dim result As New GartaNiaObjectList(Of Model.DtSearch.DtSearchQueryValidationRule)
          Dim dr As DtSearchQueryValidationRuleLoadAll
+         Dim reader As SqlClient.SqlDataReader = Nothing
 
          Try
-            dr = New DtSearchQueryValidationRuleLoadAll(DtSearchQueryValidationRuleLoadAll_DR())
+            reader = DtSearchQueryValidationRuleLoadAll_DR()
+            dr = New DtSearchQueryValidationRuleLoadAll(reader)
             While dr.Read
                ' Objects are built through the model's Create factory rather than New, unlike the
                ' noise list loader.
@@ -39,6 +41,8 @@ Namespace Model.Providers.Database
          Finally
             If dr IsNot Nothing Then
                dr.Close()
+            ElseIf reader IsNot Nothing Then
+               reader.Close()
             End If
          End Try
 
@@ -51,15 +55,20 @@ Namespace Model.Providers.Database
       End Sub
 
       ''' <summary>
-      ''' The connection is released only when LoadAll closes the reader in its Finally block.
+      ''' Once the reader is returned, the connection is released only when LoadAll closes the reader in its Finally block.
       ''' </summary>
       Private Function DtSearchQueryValidationRuleLoadAll_DR() As SqlClient.SqlDataReader
          Dim connection As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
          Dim cm As New SqlClient.SqlCommand("DtSearchQueryValidationRule_LoadAll", connection)
          cm.CommandType = CommandType.StoredProcedure
-         connection.Open()
+         Try
+            connection.Open()
 
-         Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+         Catch
+            connection.Dispose()
+            Throw
+         End Try
       End Function
 
       Private Class DtSearchQueryValidationRuleLoadAll
