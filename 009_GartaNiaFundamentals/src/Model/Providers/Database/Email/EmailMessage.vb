@@ -146,7 +146,12 @@ Namespace Model.Providers.Database.Email
       myConnection.Open()
       ' With CloseConnection the reader owns the connection. Closing the wrapper in the caller's
       ' Finally is what closes it.
-      Return myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        myConnection.Close()
+        Throw
+      End Try
     End Function
 
     Private Function EmailMessageLoadAll_DR(ascOrder As Boolean, number As Integer) As SqlDataReader
@@ -159,7 +164,12 @@ Namespace Model.Providers.Database.Email
 
       myConnection.Open()
 
-      Return myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        myConnection.Close()
+        Throw
+      End Try
 
     End Function
 
@@ -216,7 +226,12 @@ Namespace Model.Providers.Database.Email
       Dim myCommand As SqlCommand = New SqlCommand("EmailMessage_LoadWorkflowEmailsForSend", myConnection)
       myCommand.CommandType = CommandType.StoredProcedure
       myConnection.Open()
-      Return myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        myConnection.Close()
+        Throw
+      End Try
 
     End Function
 
