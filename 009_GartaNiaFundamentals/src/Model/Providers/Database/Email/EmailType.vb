@@ -266,7 +266,12 @@ Namespace Model.Providers.Database.Email
 			' CloseConnection ties the connection to the reader, so closing the reader closes the
 			' connection. Every caller must close the reader, as the Load methods do in their
 			' Finally blocks.
-			Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				con.Close()
+				Throw
+			End Try
 
 		End Function
 
@@ -280,7 +285,12 @@ Namespace Model.Providers.Database.Email
 			cmd.CommandType = CommandType.StoredProcedure
 
 			con.Open()
-			Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				con.Close()
+				Throw
+			End Try
 
 		End Function
 
@@ -294,7 +304,12 @@ Namespace Model.Providers.Database.Email
 			cmd.CommandType = CommandType.StoredProcedure
 
 			con.Open()
-			Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				con.Close()
+				Throw
+			End Try
 
 		End Function
 
@@ -362,7 +377,12 @@ Namespace Model.Providers.Database.Email
 			cmd.CommandType = CommandType.StoredProcedure
 
 			con.Open()
-			Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				con.Close()
+				Throw
+			End Try
 
 		End Function
 
