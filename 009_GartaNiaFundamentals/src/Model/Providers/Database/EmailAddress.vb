@@ -125,7 +125,12 @@ Namespace Model.Providers.Database
             ' CloseConnection ties the connection to the reader. The caller owns the reader and
             ' must close it to release the connection, as the load methods do in their Finally
             ' blocks.
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
 
         End Function
 
@@ -172,7 +177,12 @@ Namespace Model.Providers.Database
             cmd.CommandType = CommandType.StoredProcedure
 
             cn.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
 
         End Function
 
@@ -227,9 +237,12 @@ Namespace Model.Providers.Database
             cmd.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
             cmd.CommandType = CommandType.StoredProcedure
 
-            cn.Open()
-            cmd.ExecuteNonQuery()
-            cn.Close()
+            Try
+                cn.Open()
+                cmd.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
 
             ' Return values stay readable on the command after the connection is closed. Any
             ' nonzero return value gives True and 0 gives False.
@@ -397,7 +410,12 @@ Namespace Model.Providers.Database
             cmd.CommandType = CommandType.StoredProcedure
 
             cn.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
 
         End Function
 
@@ -447,7 +465,12 @@ Namespace Model.Providers.Database
             cmd.CommandType = CommandType.StoredProcedure
 
             cn.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
 
         End Function
 
