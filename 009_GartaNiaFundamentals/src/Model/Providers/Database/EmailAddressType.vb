@@ -208,9 +208,12 @@ Namespace Model.Providers.Database
 			SqlCommand.Parameters.Add("@name", SqlDbType.NVarChar, 50).Value = name
 			SqlCommand.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
 			SqlCommand.CommandType = CommandType.StoredProcedure
-			SqlConnection.Open()
-			SqlCommand.ExecuteNonQuery()
-			SqlConnection.Close()
+			Try
+				SqlConnection.Open()
+				SqlCommand.ExecuteNonQuery()
+			Finally
+				SqlConnection.Close()
+			End Try
 			' The return value is still readable after Close because it was filled when
 			' ExecuteNonQuery finished. CBool maps any nonzero RETURN to True and 0 to False.
 			Dim returnValue = CBool(SqlCommand.Parameters("@ReturnId").Value)
@@ -232,9 +235,12 @@ Namespace Model.Providers.Database
 			SqlCommand.Parameters.Add("@OnShowBitMask", SqlDbType.Int).Value = onShowBitMask
 			SqlCommand.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
 			SqlCommand.CommandType = CommandType.StoredProcedure
-			SqlConnection.Open()
-			SqlCommand.ExecuteNonQuery()
-			SqlConnection.Close()
+			Try
+				SqlConnection.Open()
+				SqlCommand.ExecuteNonQuery()
+			Finally
+				SqlConnection.Close()
+			End Try
 			' Same conversion as CheckName: nonzero is True, 0 is False.
 			Dim returnValue = CBool(SqlCommand.Parameters("@ReturnId").Value)
 			SqlConnection.Dispose()
@@ -257,7 +263,12 @@ Namespace Model.Providers.Database
 			SqlConnection.Open()
 			' CloseConnection ties the connection to the returned reader, so the caller owns it,
 			' and the connection is released only when that reader is closed.
-			Return SqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return SqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				SqlConnection.Close()
+				Throw
+			End Try
 		End Function
 
 		Private Function EmailTypeLoadAll_DR() As SqlDataReader
@@ -267,7 +278,12 @@ Namespace Model.Providers.Database
 			SqlCommand.CommandType = CommandType.StoredProcedure
 
 			SqlConnection.Open()
-			Return SqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return SqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				SqlConnection.Close()
+				Throw
+			End Try
 		End Function
 
 		Public Overrides Function InUse(ByVal emailAddressTypeId As Integer) As Boolean
@@ -279,9 +295,12 @@ Namespace Model.Providers.Database
 			SqlCommand.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
 
 			SqlCommand.CommandType = CommandType.StoredProcedure
-			SqlConnection.Open()
-			SqlCommand.ExecuteNonQuery()
-			SqlConnection.Close()
+			Try
+				SqlConnection.Open()
+				SqlCommand.ExecuteNonQuery()
+			Finally
+				SqlConnection.Close()
+			End Try
 
 			' True for any nonzero RETURN from EmailAddress_ExistByType, False for 0.
 			Dim returnValue = CBool(SqlCommand.Parameters("@ReturnId").Value)
@@ -340,7 +359,12 @@ Namespace Model.Providers.Database
 
 			' Open the connection and execute
 			SqlConnection.Open()
-			Return SqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return SqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				SqlConnection.Close()
+				Throw
+			End Try
 		End Function
 
 		Public Overrides Function LoadByTableId(ByVal tableId As TableId) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.AddressBook.EmailAddressType)
@@ -401,7 +425,12 @@ Namespace Model.Providers.Database
 			SqlCommand.CommandType = CommandType.StoredProcedure
 
 			SqlConnection.Open()
-			Return SqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return SqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				SqlConnection.Close()
+				Throw
+			End Try
 		End Function
 #End Region
 
