@@ -73,7 +73,12 @@ Namespace Model.Providers.Database
 			Dim cmd As New SQLCommand("EncryptContract_LoadAll", cn)
 			cmd.CommandType = CommandType.StoredProcedure
 			cn.Open()
-			Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				cn.Close()
+				Throw
+			End Try
 
 		End Function
 
@@ -119,7 +124,12 @@ Namespace Model.Providers.Database
 			cmd.Parameters.Add("@encryptContractId", SqlDbType.Int).Value = encryptContractId
 			cmd.CommandType = CommandType.StoredProcedure
 			cn.Open()
-			Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				cn.Close()
+				Throw
+			End Try
 
 		End Function
 
