@@ -75,6 +75,7 @@ Namespace Model.Providers.Database.Explorers
 				Return 0
 
 			Catch ex As Exception
+				GartaNia.Fundamentals.Model.Log.LogException.LogFromServer(Me.DatabaseProvider, ex, True)
 				Return 0
 			Finally
 				SQLConnection.Close()
