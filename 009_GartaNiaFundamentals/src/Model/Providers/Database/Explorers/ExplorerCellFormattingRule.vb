@@ -53,9 +53,9 @@ Namespace Model.Providers.Database.Explorers
         explorerCellFormattingRule.ExplorerCellFormattingRuleId = returnId
         Return returnId
       Catch ex As Exception
-        ' Any failure, including a failed connection, is swallowed here. Nothing in an Integer
-        ' function yields 0, and the rule's id is left as it was.
-        Return Nothing
+        ' Any failure, including a failed connection, is passed on to the caller, and the rule's
+        ' id is left as it was.
+        Throw
       Finally
         ' Runs on both paths, including after the Return statements above, so the connection is
         ' always closed.
@@ -125,7 +125,12 @@ Namespace Model.Providers.Database.Explorers
       cmd.Parameters.Add("@ExplorerColumnDescriptorId", SqlDbType.Int).Value = explorerColumnDescriptorId
       cmd.CommandType = CommandType.StoredProcedure
       con.Open()
-      Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        con.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
@@ -166,7 +171,12 @@ Namespace Model.Providers.Database.Explorers
       cmd.Parameters.Add("@ParentNodeType", SqlDbType.Int).Value = CInt(parentType)
       cmd.CommandType = CommandType.StoredProcedure
       con.Open()
-      Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        con.Close()
+        Throw
+      End Try
     End Function
 
     Private Class LoadByExplorerColumnDescriptorIdDR
