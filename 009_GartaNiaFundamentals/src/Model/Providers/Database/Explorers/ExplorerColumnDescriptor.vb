@@ -50,11 +50,14 @@ Namespace Model.Providers.Database.Explorers
       cmd.Parameters.Add("@Name", SqlDbType.NVarChar, 50).Value = name
       cmd.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
       cmd.CommandType = CommandType.StoredProcedure
-      con.Open()
-      cmd.ExecuteNonQuery()
-      ' The return value is read after closing. Parameter values stay readable once the command
-      ' has executed.
-      con.Close()
+      Try
+        con.Open()
+        cmd.ExecuteNonQuery()
+      Finally
+        ' The return value is read after closing. Parameter values stay readable once the command
+        ' has executed.
+        con.Close()
+      End Try
       Dim returnvalue = CType(cmd.Parameters("@ReturnId").Value, Boolean)
       con.Dispose()
       Return returnvalue
@@ -232,7 +235,12 @@ Namespace Model.Providers.Database.Explorers
       cmd.Parameters.Add("@ExplorerViewId", SqlDbType.Int).Value = explorerViewId
       cmd.CommandType = CommandType.StoredProcedure
       con.Open()
-      Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        con.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
