@@ -40,14 +40,17 @@ Namespace Model.Providers.Database.Explorers
       ' Create and add the parameters to prevent sql injection attacks
       myCommand.Parameters.Add("@Id", SqlDbType.Int).Value = id
 
-      ' Open the connection to the database
-      myConnection.Open()
+      Try
+        ' Open the connection to the database
+        myConnection.Open()
 
-      ' Execute the command
-      myCommand.ExecuteNonQuery()
-
-      ' Close the connection
-      myConnection.Close()
+        ' Execute the command
+        myCommand.ExecuteNonQuery()
+      Finally
+        ' Close the connection
+        myConnection.Close()
+        myCommand.Dispose()
+      End Try
 
     End Sub
 
@@ -76,14 +79,16 @@ Namespace Model.Providers.Database.Explorers
         .Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
       End With
 
-      ' Open the connection to the database
-      myConnection.Open()
+      Try
+        ' Open the connection to the database
+        myConnection.Open()
 
-      ' Execute the command
-      myCommand.ExecuteNonQuery()
-
-      ' Close the connection
-      myConnection.Close()
+        ' Execute the command
+        myCommand.ExecuteNonQuery()
+      Finally
+        ' Close the connection
+        myConnection.Close()
+      End Try
 
       ' If the explorerSorting id is changed then update the object with the new id
       Dim idReturned As Integer = CInt(myCommand.Parameters("@ReturnId").Value)
@@ -155,7 +160,12 @@ Namespace Model.Providers.Database.Explorers
       myCommand.Parameters.Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.UserId
       myCommand.CommandType = CommandType.StoredProcedure
       myConnection.Open()
-      Return myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        myConnection.Close()
+        Throw
+      End Try
 
     End Function
 
