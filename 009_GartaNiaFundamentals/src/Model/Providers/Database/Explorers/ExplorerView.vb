@@ -39,9 +39,12 @@ Namespace Model.Providers.Database.Explorers
             cmd.Parameters.Add("@Name", SqlDbType.NVarChar, 255).Value = name
             cmd.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
             cmd.CommandType = CommandType.StoredProcedure
-            cn.Open()
-            cmd.ExecuteNonQuery()
-            cn.Close()
+            Try
+                cn.Open()
+                cmd.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
             ' A stored procedure return value is an int. Any nonzero value converts to True and 0
             ' converts to False, and a procedure that ends without RETURN gives 0. The value is
             ' already filled once ExecuteNonQuery returns, so reading it after Close works.
@@ -482,7 +485,12 @@ Namespace Model.Providers.Database.Explorers
             cmd.Parameters.Add("@ExplorerViewId", SqlDbType.Int).Value = explorerViewId
             cmd.CommandType = CommandType.StoredProcedure
             cn.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
 #End Region
 
@@ -525,7 +533,12 @@ Namespace Model.Providers.Database.Explorers
             cmd.Parameters.Add("@UserId", SqlDbType.Int).Value = userId
             cmd.CommandType = CommandType.StoredProcedure
             cn.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
 #End Region
 
@@ -565,7 +578,12 @@ Namespace Model.Providers.Database.Explorers
             cmd.Parameters.Add("@LoadShared", SqlDbType.Bit).Value = loadShared
             cmd.CommandType = CommandType.StoredProcedure
             cn.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
 #End Region
 
@@ -608,7 +626,12 @@ Namespace Model.Providers.Database.Explorers
             cmd.Parameters.Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.UserId
             cmd.CommandType = CommandType.StoredProcedure
             cn.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
 #End Region
 
