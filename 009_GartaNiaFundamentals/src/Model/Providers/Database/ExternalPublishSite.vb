@@ -25,9 +25,12 @@ Namespace Model.Providers.Database
             Dim comm As New SqlCommand("ExternalPublishSite_Delete", conn)
             comm.Parameters.Add("@ExternalPublishSiteId", SqlDbType.Int).Value = id
             comm.CommandType = CommandType.StoredProcedure
-            conn.Open()
-            comm.ExecuteNonQuery()
-            conn.Close()
+            Try
+                conn.Open()
+                comm.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
         End Sub
 
         ''' <summary>
@@ -61,9 +64,12 @@ Namespace Model.Providers.Database
                 .Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
             End With
             comm.CommandType = CommandType.StoredProcedure
-            conn.Open()
-            comm.ExecuteNonQuery()
-            conn.Close()
+            Try
+                conn.Open()
+                comm.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
             externalPublishSite.ExternalPublishSiteId = CType(comm.Parameters("@ReturnId").Value, Integer)
             conn.Dispose()
             Return externalPublishSite.ExternalPublishSiteId
@@ -84,9 +90,12 @@ Namespace Model.Providers.Database
                 .Add("@ReturnResult", SqlDbType.Bit).Direction = ParameterDirection.ReturnValue
             End With
             comm.CommandType = CommandType.StoredProcedure
-            conn.Open()
-            comm.ExecuteNonQuery()
-            conn.Close()
+            Try
+                conn.Open()
+                comm.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
             Dim result As Boolean = CBool(comm.Parameters("@ReturnResult").Value)
             conn.Dispose()
             Return result
@@ -281,7 +290,12 @@ Namespace Model.Providers.Database
             conn.Open()
             ' CloseConnection closes conn when the reader is closed; conn is not kept anywhere
             ' else, so the reader must be closed.
-            Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
         End Function
 
         Private Class ExternalPublishSiteLoadById
@@ -567,9 +581,12 @@ Namespace Model.Providers.Database
             Dim comm As New SqlCommand("ExternalPublishSite_MoveUp", conn)
             comm.Parameters.Add("@ExternalPublishSiteId", SqlDbType.Int).Value = id
             comm.CommandType = CommandType.StoredProcedure
-            conn.Open()
-            comm.ExecuteNonQuery()
-            conn.Close()
+            Try
+                conn.Open()
+                comm.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
         End Sub
 
         ''' <summary>
@@ -580,9 +597,12 @@ Namespace Model.Providers.Database
             Dim comm As New SqlCommand("ExternalPublishSite_MoveDown", conn)
             comm.Parameters.Add("@ExternalPublishSiteId", SqlDbType.Int).Value = id
             comm.CommandType = CommandType.StoredProcedure
-            conn.Open()
-            comm.ExecuteNonQuery()
-            conn.Close()
+            Try
+                conn.Open()
+                comm.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
         End Sub
 
         Private Function ExternalPublishSiteLoadById_DR(ByVal id As Integer) As SqlDataReader
@@ -591,7 +611,12 @@ Namespace Model.Providers.Database
             comm.Parameters.Add("@ExternalPublishSiteId", SqlDbType.Int).Value = id
             comm.CommandType = CommandType.StoredProcedure
             conn.Open()
-            Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
         End Function
 
         Private Function ExternalPublishSiteLoadByElement_DR(ByVal recordId As Integer, ByVal tableId As Enums.TableId, ByVal isPublished As Boolean) As SqlDataReader
@@ -605,7 +630,12 @@ Namespace Model.Providers.Database
             comm.Parameters.Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.UserId
             comm.CommandType = CommandType.StoredProcedure
             conn.Open()
-            Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
         End Function
 
 
