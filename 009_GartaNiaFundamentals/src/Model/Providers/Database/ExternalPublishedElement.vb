@@ -53,8 +53,11 @@ Public Class ExternalPublishedElement
 		sqlCmd.CommandType = Data.CommandType.StoredProcedure
 
 		sqlConn.Open()
-		sqlCmd.ExecuteNonQuery()
-		sqlConn.Close()
+		Try
+			sqlCmd.ExecuteNonQuery()
+		Finally
+			sqlConn.Close()
+		End Try
 
 	End Sub
 
@@ -74,8 +77,11 @@ Public Class ExternalPublishedElement
 		sqlCmd.CommandType = Data.CommandType.StoredProcedure
 
 		sqlConn.Open()
-		sqlCmd.ExecuteNonQuery()
-		sqlConn.Close()
+		Try
+			sqlCmd.ExecuteNonQuery()
+		Finally
+			sqlConn.Close()
+		End Try
 
 	End Sub
 
@@ -132,8 +138,11 @@ Public Class ExternalPublishedElement
 		sqlCmd.CommandType = Data.CommandType.StoredProcedure
 
 		sqlConn.Open()
-		sqlCmd.ExecuteNonQuery()
-		sqlConn.Close()
+		Try
+			sqlCmd.ExecuteNonQuery()
+		Finally
+			sqlConn.Close()
+		End Try
 
 		' Return values are filled in once the command has finished, so reading this after the
 		' connection is closed is valid. A procedure that ends without an explicit RETURN yields
@@ -492,7 +501,12 @@ Public Class ExternalPublishedElement
 		' CommandBehavior.CloseConnection ties the connection to the reader. The connection stays
 		' open until the reader is closed, so every caller must close the returned reader. The
 		' Load methods call Close on the wrapper in their Finally blocks for this.
-		Return sqlCmd.ExecuteReader(CommandBehavior.CloseConnection)
+		Try
+			Return sqlCmd.ExecuteReader(CommandBehavior.CloseConnection)
+		Catch
+			sqlConn.Close()
+			Throw
+		End Try
 
 	End Function
 
@@ -506,7 +520,12 @@ Public Class ExternalPublishedElement
 		sqlCmd.CommandType = CommandType.StoredProcedure
 
 		sqlConn.Open()
-		Return sqlCmd.ExecuteReader(CommandBehavior.CloseConnection)
+		Try
+			Return sqlCmd.ExecuteReader(CommandBehavior.CloseConnection)
+		Catch
+			sqlConn.Close()
+			Throw
+		End Try
 
 	End Function
 
@@ -522,7 +541,12 @@ Public Class ExternalPublishedElement
 		sqlCmd.CommandType = CommandType.StoredProcedure
 
 		sqlConn.Open()
-		Return sqlCmd.ExecuteReader(CommandBehavior.CloseConnection)
+		Try
+			Return sqlCmd.ExecuteReader(CommandBehavior.CloseConnection)
+		Catch
+			sqlConn.Close()
+			Throw
+		End Try
 
 	End Function
 
@@ -554,7 +578,12 @@ Public Class ExternalPublishedElement
 		sqlCmd.CommandType = CommandType.StoredProcedure
 
 		sqlConn.Open()
-		Return sqlCmd.ExecuteReader(CommandBehavior.CloseConnection)
+		Try
+			Return sqlCmd.ExecuteReader(CommandBehavior.CloseConnection)
+		Catch
+			sqlConn.Close()
+			Throw
+		End Try
 
 	End Function
 
@@ -573,7 +602,12 @@ Public Class ExternalPublishedElement
 		sqlCmd.CommandType = CommandType.StoredProcedure
 
 		sqlConn.Open()
-		Return sqlCmd.ExecuteReader(CommandBehavior.CloseConnection)
+		Try
+			Return sqlCmd.ExecuteReader(CommandBehavior.CloseConnection)
+		Catch
+			sqlConn.Close()
+			Throw
+		End Try
 
 	End Function
 
