@@ -270,9 +270,9 @@ Namespace Model.Providers.Database.Favourites
             End Try
 
             ' Logging starts only after the delete has completed and its connection is closed.
-            ' Every entry must convert with CInt; an empty entry, such as one from a trailing ';',
-            ' throws here after the rows are already gone.
-            Dim recordIds As String() = recordString.Split(CType(";", Char))
+            ' Every entry must convert with CInt; empty entries, such as one from a trailing ';',
+            ' are skipped.
+            Dim recordIds As String() = recordString.Split(New Char() {CType(";", Char)}, StringSplitOptions.RemoveEmptyEntries)
             For Each recordId As String In recordIds
                 ' One RemovedfromClipboard entry per record id, attributed to the provider's
                 ' current user.
