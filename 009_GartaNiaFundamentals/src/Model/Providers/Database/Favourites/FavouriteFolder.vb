@@ -46,9 +46,12 @@ Namespace Model.Providers.Database.Favourites
             ' run.
             ComDB.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
             ComDB.CommandType = CommandType.StoredProcedure
-            conDB.Open()
-            ComDB.ExecuteNonQuery()
-            conDB.Close()
+            Try
+                conDB.Open()
+                ComDB.ExecuteNonQuery()
+            Finally
+                conDB.Close()
+            End Try
             ' Any nonzero return value counts as True (name in use). Zero means the name is free.
             Dim returnBoolean = CBool(ComDB.Parameters("@ReturnId").Value)
 
@@ -101,8 +104,7 @@ Namespace Model.Providers.Database.Favourites
             ObjectData.CreatedBy_DisplayName = GartaNia.Fundamentals.Model.Users.UserInformation.LoadById(Provider, dr.UserId, "").DisplayName
         End Sub
         ''' <summary>
-        ''' The caller owns the returned reader and must close it. Closing it is the only thing that
-        ''' closes conDB.
+        ''' The caller owns the returned reader and must close it. Closing it closes conDB.
         ''' </summary>
         Private Function FavouriteFolderLoadByParentId_DR(ByVal parentId As Int32, ByVal userId As Int32, Optional loadAll As Boolean = False) As SqlDataReader
             Dim conDB As New SqlConnection(DatabaseProvider.ConnectionString)
@@ -114,7 +116,12 @@ Namespace Model.Providers.Database.Favourites
             conDB.Open()
             ' CloseConnection ties the connection's lifetime to the reader, because conDB goes out
             ' of scope here.
-            Return ComDB.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return ComDB.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conDB.Close()
+                Throw
+            End Try
         End Function
 
 
@@ -152,7 +159,12 @@ Namespace Model.Providers.Database.Favourites
             ComDB.CommandType = CommandType.StoredProcedure
             ComDB.Parameters.Add("@FavouriteFolderId", SqlDbType.Int).Value = favouriteFolderId
             conDB.Open()
-            Return ComDB.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return ComDB.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conDB.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -246,7 +258,12 @@ Namespace Model.Providers.Database.Favourites
             ' Sent as a bit, so True becomes 1 and False becomes 0 for the procedure.
             ComDB.Parameters.Add("@ShowChildrenIndicationForContent", SqlDbType.Bit).Value = showChildrenIndicationForContent
             conDB.Open()
-            Return ComDB.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return ComDB.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conDB.Close()
+                Throw
+            End Try
         End Function
 
 
