@@ -164,7 +164,12 @@ Namespace Model.Providers.Database.Favourites
       Command.Parameters.Add("@ShowAll", SqlDbType.Bit).Value = showAll
 
       Connection.Open()
-      Return (Command.ExecuteReader(CommandBehavior.CloseConnection))
+      Try
+        Return (Command.ExecuteReader(CommandBehavior.CloseConnection))
+      Catch
+        Connection.Close()
+        Throw
+      End Try
 
     End Function
 
@@ -239,7 +244,12 @@ Namespace Model.Providers.Database.Favourites
 
       Command.Parameters.Add("@UserId", SqlDbType.Int).Value = userId
       Connection.Open()
-      Return (Command.ExecuteReader(CommandBehavior.CloseConnection))
+      Try
+        Return (Command.ExecuteReader(CommandBehavior.CloseConnection))
+      Catch
+        Connection.Close()
+        Throw
+      End Try
 
     End Function
 
@@ -307,7 +317,12 @@ Namespace Model.Providers.Database.Favourites
       Command.Parameters.Add("@FavouriteTabId", SqlDbType.Int).Value = favouriteTabId
 
       Connection.Open()
-      Return (Command.ExecuteReader(CommandBehavior.CloseConnection))
+      Try
+        Return (Command.ExecuteReader(CommandBehavior.CloseConnection))
+      Catch
+        Connection.Close()
+        Throw
+      End Try
 
     End Function
 
