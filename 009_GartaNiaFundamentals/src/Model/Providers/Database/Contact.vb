@@ -92,6 +92,7 @@ Namespace Model.Providers.Database
                 ' must close it even when filling a row throws.
                 dr = New ContactLoadByName(ContactLoadByName_DR(name))
                 While dr.Read
+                    ObjectData = Nothing
                     Select Case dr.TableId
                         Case GartaNia.Fundamentals.Enums.TableId.Persons
                             ObjectData = New GartaNia.Fundamentals.Model.AddressBook.Person(DatabaseProvider)
@@ -607,6 +608,7 @@ Namespace Model.Providers.Database
             Try
                 dr = New ContactLoadByContactTypeId_LastEdited(ContactLoadByContactTypeId_LastEdited_DR(tableId, contactTypeId, editedAfter))
                 While dr.Read
+                    ObjectData = Nothing
                     Select Case dr.TableId
                         Case GartaNia.Fundamentals.Enums.TableId.Persons
                             ObjectData = New GartaNia.Fundamentals.Model.AddressBook.Person(DatabaseProvider)
@@ -648,6 +650,7 @@ Namespace Model.Providers.Database
                 ' All flags except loadCompanyName go to the procedure.
                 dr = New Contact_LoadStandaloneContactsByContactTypeId(Contact_LoadStandaloneContactsByContactTypeId_DR(tableId, contactTypeId, loadShortcuts, loadChildPersonsSign, checkPermissions, loadDisabledContacts))
                 While dr.Read
+                    ObjectData = Nothing
                     Select Case dr.TableId
                         Case GartaNia.Fundamentals.Enums.TableId.Persons
                             ObjectData = New GartaNia.Fundamentals.Model.AddressBook.Person(DatabaseProvider)
