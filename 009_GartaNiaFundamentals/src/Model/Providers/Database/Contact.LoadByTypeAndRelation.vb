@@ -123,6 +123,7 @@ Partial Public Class Contact
             While dr.Read
 
                 'Create object
+                newObject = Nothing
                 Select Case dr.TableId
                     Case TableId.Personer
                         newObject = New Model.AddressBook.Person(DatabaseProvider)
