@@ -24,8 +24,8 @@ Partial Public Class Document : Inherits GartaNia.Fundamentals.Model.Providers.D
 		Try
 			connection.Open()
 
-			' A NULL first column comes back as an empty string.
-			result = command.ExecuteScalar().ToString
+			' A NULL first column or no row comes back as an empty string.
+			result = System.Convert.ToString(command.ExecuteScalar())
 		Finally
 			connection.Close()
 		End Try
