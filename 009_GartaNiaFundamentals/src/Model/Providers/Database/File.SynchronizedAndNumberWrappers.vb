@@ -1146,6 +1146,7 @@ Partial Public Class File
       _HasWebPage = SQLDataReader.GetOrdinal("HasWebPage")
       _AutomaticDiscardingCodeId = SQLDataReader.GetOrdinal("AutomaticDiscardingCodeId")
       _AutomaticDiscardingState = SQLDataReader.GetOrdinal("AutomaticDiscardingState")
+      _TreeNodeFont = SQLDataReader.GetOrdinal("TreeNodeFont")
       _PermissionRootRecordId = SQLDataReader.GetOrdinal("PermissionRootRecordId")
       _PermissionRootTableId = SQLDataReader.GetOrdinal("PermissionRootTableId")
       _PermissionsDisconnected = SQLDataReader.GetOrdinal("PermissionsDisconnected")
