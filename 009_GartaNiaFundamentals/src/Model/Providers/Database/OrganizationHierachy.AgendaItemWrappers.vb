@@ -204,6 +204,7 @@ Namespace Model.Providers.Database
         _LastEditedBy = GartaNiaDB.SQLDataReader.GetOrdinal("LastEditedBy")
         _LastEditedBy_Name = GartaNiaDB.SQLDataReader.GetOrdinal("LastEditedBy_Name")
         _Summary = GartaNiaDB.SQLDataReader.GetOrdinal("Summary")
+        _Description = GartaNiaDB.SQLDataReader.GetOrdinal("Description")
         _FileId = GartaNiaDB.SQLDataReader.GetOrdinal("FileId")
         _Number = GartaNiaDB.SQLDataReader.GetOrdinal("Number")
         _MajorVersion = GartaNiaDB.SQLDataReader.GetOrdinal("MajorVersion")
