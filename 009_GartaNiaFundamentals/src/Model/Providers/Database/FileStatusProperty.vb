@@ -128,6 +128,7 @@ Namespace Model.Providers.Database
 
         cn.Open()
         command.ExecuteNonQuery()
+        fileStatusProperty.FileStatusPropertyId = CInt(command.Parameters("@returnId").Value)
       Finally
         cn.Close()
       End Try
