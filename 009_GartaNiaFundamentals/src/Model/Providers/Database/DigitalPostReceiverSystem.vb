@@ -17,8 +17,8 @@ Namespace Model.Providers.Database
         End Property
 
         ''' <summary>
-        ''' Errors from the procedure are caught and dropped, so the caller gets no sign of whether
-        ''' a row was deleted.
+        ''' Errors from the procedure reach the caller. The connection is closed in Finally either
+        ''' way.
         ''' </summary>
         Public Overrides Sub Delete(ByVal id As Integer)
             Dim Conn As New SqlConnection(DatabaseProvider.ConnectionString)
@@ -31,7 +31,7 @@ Namespace Model.Providers.Database
                 Conn.Open()
                 Comm.ExecuteNonQuery()
             Catch ex As Exception
-
+                Throw
             Finally
                 Conn.Close()
             End Try
