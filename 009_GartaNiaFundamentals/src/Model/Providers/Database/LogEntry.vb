@@ -29,8 +29,8 @@ Namespace Model.Providers.Database
             ' and ignores RecordId.
             If Not (String.IsNullOrEmpty(logEntry.RecordIdList)) Then
                 ' Leading and trailing semicolons are trimmed before splitting, so ";12;15;"
-                ' yields the ids 12 and 15. An empty middle piece, as in "12;;15", reaches CInt as
-                ' an empty string and throws, and so does any non-numeric piece.
+                ' yields the ids 12 and 15. An empty middle piece, as in "12;;15", is skipped; a
+                ' non-numeric piece throws.
                 Dim recordIdsArray() As String = logEntry.RecordIdList.Trim(";").Split(";")
                 ' EntryData is split the same way and paired with the ids by position, so ids
                 ' "12;15" with data "a;b" save (12, "a") and (15, "b"). It must have at least as
@@ -43,6 +43,7 @@ Namespace Model.Providers.Database
                 For index As Integer = 0 To recordIdsArray.Length - 1
                     ' TableId, ActionId, PerformedBy, the contact list, FileId and LogEntryId are
                     ' shared by every row of the batch.
+                    If recordIdsArray(index) = "" Then Continue For
                     SaveLog(CInt(recordIdsArray(index)), logEntry.TableId, logEntry.ActionId,
                             logEntry.PerformedBy,
                             entryDataArray(index), logEntry.SendToContactIdList,
