@@ -101,7 +101,12 @@ Partial Public Class Contact
 
         ' CloseConnection ties the connection's lifetime to the reader. The caller must close the
         ' reader, as the Finally blocks do, or the connection stays open.
-        Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            c.Close()
+            Throw
+        End Try
 
     End Function
 
@@ -118,6 +123,7 @@ Partial Public Class Contact
             While dr.Read
 
                 'Create object
+                newObject = Nothing
                 Select Case dr.TableId
                     Case TableId.Personer
                         newObject = New Model.AddressBook.Person(DatabaseProvider)
@@ -257,7 +263,12 @@ Partial Public Class Contact
 
         c.Open()
 
-        Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            c.Close()
+            Throw
+        End Try
 
     End Function
 
@@ -407,7 +418,12 @@ Partial Public Class Contact
 
         c.Open()
 
-        Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            c.Close()
+            Throw
+        End Try
 
     End Function
 
@@ -432,7 +448,12 @@ Partial Public Class Contact
 
         c.Open()
 
-        Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            c.Close()
+            Throw
+        End Try
 
     End Function
 
@@ -531,7 +552,12 @@ Partial Public Class Contact
 
         c.Open()
 
-        Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            c.Close()
+            Throw
+        End Try
 
     End Function
 
@@ -573,9 +599,10 @@ Partial Public Class Contact
             End While
 
         Catch ex As Exception
-            ' Any exception discards the rows read so far and returns an empty dictionary, so a
-            ' failed load looks the same to callers as a person with no companies.
+            ' Any exception discards the rows read so far and is passed on to the caller, so a
+            ' failed load is not taken for a person with no companies.
             data = New GartaNiaDictionary(Of Model.AddressBook.Contact, Model.AddressBook.ContactPosition)
+            Throw
         Finally
             If dr IsNot Nothing Then
                 dr.Close()
@@ -665,7 +692,12 @@ Partial Public Class Contact
 
         c.Open()
 
-        Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            c.Close()
+            Throw
+        End Try
 
     End Function
 
@@ -730,9 +762,10 @@ Partial Public Class Contact
             End While
 
         Catch ex As Exception
-            ' Any exception discards partial results and returns an empty dictionary, so callers
-            ' cannot tell a failure from a company with no related persons.
+            ' Any exception discards partial results and is passed on to the caller, so a failure
+            ' is not taken for a company with no related persons.
             data = New GartaNiaDictionary(Of Model.AddressBook.Contact, Model.AddressBook.ContactPosition)
+            Throw
         Finally
             If dr IsNot Nothing Then
                 dr.Close()

@@ -92,6 +92,7 @@ Namespace Model.Providers.Database
                 ' must close it even when filling a row throws.
                 dr = New ContactLoadByName(ContactLoadByName_DR(name))
                 While dr.Read
+                    ObjectData = Nothing
                     Select Case dr.TableId
                         Case GartaNia.Fundamentals.Enums.TableId.Persons
                             ObjectData = New GartaNia.Fundamentals.Model.AddressBook.Person(DatabaseProvider)
@@ -203,7 +204,13 @@ Namespace Model.Providers.Database
             command.Parameters.Add("@RemoveGarbageSorting", SqlDbType.Bit).Value = GetRemoveGarbageSorting()
             command.CommandType = CommandType.StoredProcedure
             connection.Open()
-            Dim dr = command.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim dr As SqlDataReader
+            Try
+                dr = command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connection.Dispose()
+                Throw
+            End Try
             Return dr
         End Function
 #End Region
@@ -311,7 +318,13 @@ Namespace Model.Providers.Database
             command.Parameters.Add("@account", SqlDbType.NVarChar, 255).Value = account
             command.CommandType = CommandType.StoredProcedure
             connection.Open()
-            Dim dr = command.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim dr As SqlDataReader
+            Try
+                dr = command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connection.Dispose()
+                Throw
+            End Try
             Return dr
         End Function
 #End Region
@@ -493,7 +506,13 @@ Namespace Model.Providers.Database
             command.Parameters.Add("@userId", SqlDbType.Int).Value = DatabaseProvider.UserId
             command.CommandType = CommandType.StoredProcedure
             connection.Open()
-            Dim dr = command.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim dr As SqlDataReader
+            Try
+                dr = command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connection.Dispose()
+                Throw
+            End Try
             Return dr
         End Function
 #End Region
@@ -589,6 +608,7 @@ Namespace Model.Providers.Database
             Try
                 dr = New ContactLoadByContactTypeId_LastEdited(ContactLoadByContactTypeId_LastEdited_DR(tableId, contactTypeId, editedAfter))
                 While dr.Read
+                    ObjectData = Nothing
                     Select Case dr.TableId
                         Case GartaNia.Fundamentals.Enums.TableId.Persons
                             ObjectData = New GartaNia.Fundamentals.Model.AddressBook.Person(DatabaseProvider)
@@ -630,6 +650,7 @@ Namespace Model.Providers.Database
                 ' All flags except loadCompanyName go to the procedure.
                 dr = New Contact_LoadStandaloneContactsByContactTypeId(Contact_LoadStandaloneContactsByContactTypeId_DR(tableId, contactTypeId, loadShortcuts, loadChildPersonsSign, checkPermissions, loadDisabledContacts))
                 While dr.Read
+                    ObjectData = Nothing
                     Select Case dr.TableId
                         Case GartaNia.Fundamentals.Enums.TableId.Persons
                             ObjectData = New GartaNia.Fundamentals.Model.AddressBook.Person(DatabaseProvider)
