@@ -164,13 +164,17 @@ Namespace Model.Providers.Database
             sqlCommand.CommandType = CommandType.StoredProcedure
             sqlConnection.Open()
 
-            reader = sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
-            documentIds = New List(Of Integer)
-            Do While reader.Read
-                ' CInt throws if a returned first column is DBNull.
-                documentIds.Add(CInt(reader.Item(0)))
-            Loop
-            sqlConnection.Close()
+            Try
+                reader = sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                documentIds = New List(Of Integer)
+                Do While reader.Read
+                    ' CInt throws if a returned first column is DBNull.
+                    documentIds.Add(CInt(reader.Item(0)))
+                Loop
+                reader.Close()
+            Finally
+                sqlConnection.Close()
+            End Try
 
             If sqlCommand.Parameters("@EntryDataId").Value IsNot DBNull.Value Then
                 entryDataId = System.Convert.ToInt32(sqlCommand.Parameters("@EntryDataId").Value)
@@ -199,9 +203,12 @@ Namespace Model.Providers.Database
             ' The enum value must fit in TinyInt, 0 to 255.
             sqlCommand.Parameters.Add("@LogActionTypeId", SqlDbType.TinyInt).Value = CInt(logActionType)
             sqlCommand.CommandType = CommandType.StoredProcedure
-            sqlConnection.Open()
-            sqlCommand.ExecuteNonQuery()
-            sqlConnection.Close()
+            Try
+                sqlConnection.Open()
+                sqlCommand.ExecuteNonQuery()
+            Finally
+                sqlConnection.Close()
+            End Try
 
             ' Always returns True; failures surface only as exceptions.
             Return True
@@ -254,19 +261,23 @@ Namespace Model.Providers.Database
             sqlConnection.Open()
             Dim SqlDataReader_ As SqlDataReader = sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
 
-            ' Returns {"0"} or {"1"} for those exact values. Any other first-column value is split
-            ' on semicolons, so "12;15" gives {"12", "15"} and a DBNull column gives one empty
-            ' string. Returns Nothing when no row comes back.
-            If SqlDataReader_.Read Then
-                If SqlDataReader_(0).ToString = "0" Then
-                    Return {"0"}
+            Try
+                ' Returns {"0"} or {"1"} for those exact values. Any other first-column value is split
+                ' on semicolons, so "12;15" gives {"12", "15"} and a DBNull column gives one empty
+                ' string. Returns Nothing when no row comes back.
+                If SqlDataReader_.Read Then
+                    If SqlDataReader_(0).ToString = "0" Then
+                        Return {"0"}
+                    End If
+                    If SqlDataReader_(0).ToString = "1" Then
+                        Return {"1"}
+                    End If
+                    Return SqlDataReader_(0).ToString.Split(";"c)
                 End If
-                If SqlDataReader_(0).ToString = "1" Then
-                    Return {"1"}
-                End If
-                Return SqlDataReader_(0).ToString.Split(";"c)
-            End If
-            Return Nothing
+                Return Nothing
+            Finally
+                SqlDataReader_.Close()
+            End Try
         End Function
 
         Public Overrides Function IsExists(fileId As Integer) As Boolean
