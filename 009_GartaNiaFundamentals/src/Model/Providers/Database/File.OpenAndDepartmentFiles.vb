@@ -66,9 +66,12 @@ Namespace Model.Providers.Database
             command.CommandType = CommandType.StoredProcedure
 
             ' Execute the command
-            connection.Open()
-            command.ExecuteNonQuery()
-            connection.Close()
+            Try
+                connection.Open()
+                command.ExecuteNonQuery()
+            Finally
+                connection.Close()
+            End Try
 
             ' The procedure's RETURN value is only filled in after ExecuteNonQuery completes, so
             ' it is read last. CType turns 0 into False and any other integer into True.
@@ -92,9 +95,12 @@ Namespace Model.Providers.Database
             command.CommandType = System.Data.CommandType.StoredProcedure
 
             ' Execute the command
-            connection.Open()
-            command.ExecuteNonQuery()
-            connection.Close()
+            Try
+                connection.Open()
+                command.ExecuteNonQuery()
+            Finally
+                connection.Close()
+            End Try
         End Sub
 #End Region
 
