@@ -29,11 +29,16 @@ Namespace Model.Providers.Database
 
       sqlCommand.CommandType = CommandType.StoredProcedure
 
-      SqlConnection.Open()
-      ' CloseConnection hands the open connection to the returned reader. Closing the reader is
-      ' what closes the connection, so the caller must close the reader. This method never closes
-      ' the connection itself.
-      Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        SqlConnection.Open()
+        ' CloseConnection hands the open connection to the returned reader. Closing the reader is
+        ' what closes the connection, so the caller must close the reader. Once the reader is
+        ' returned, this method never closes the connection itself.
+        Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        SqlConnection.Dispose()
+        Throw
+      End Try
     End Function
 
 
@@ -160,11 +165,16 @@ Namespace Model.Providers.Database
       sqlCommand.CommandType = CommandType.StoredProcedure
 
 
-      SqlConnection.Open()
+      Try
+        SqlConnection.Open()
 
-      ' As with the other readers, closing the returned reader also closes this connection,
-      ' because of CloseConnection.
-      Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+        ' As with the other readers, closing the returned reader also closes this connection,
+        ' because of CloseConnection.
+        Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        SqlConnection.Dispose()
+        Throw
+      End Try
 
     End Function
 
@@ -282,10 +292,15 @@ Namespace Model.Providers.Database
       sqlCommand.Parameters.Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.UserId
       sqlCommand.CommandType = CommandType.StoredProcedure
 
-      SqlConnection.Open()
-      ' Closing the returned reader closes this connection, so the caller's Finally is the only
-      ' place the connection is released.
-      Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        SqlConnection.Open()
+        ' Closing the returned reader closes this connection, so once the reader is returned the
+        ' caller's Finally is the only place the connection is released.
+        Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        SqlConnection.Dispose()
+        Throw
+      End Try
 
     End Function
 
