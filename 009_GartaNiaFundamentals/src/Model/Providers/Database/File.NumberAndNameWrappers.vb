@@ -1074,6 +1074,7 @@ Namespace Model.Providers.Database
 				Me._RefNodeId = GartaNiaDB.SQLDataReader.GetOrdinal("RefNodeId")
 				Me._NodeType = GartaNiaDB.SQLDataReader.GetOrdinal("NodeType")
 				Me._OUId = GartaNiaDB.SQLDataReader.GetOrdinal("OUId")
+				Me._Title = GartaNiaDB.SQLDataReader.GetOrdinal("Title")
 				Me._Description = GartaNiaDB.SQLDataReader.GetOrdinal("Description")
 				Me._Sort = GartaNiaDB.SQLDataReader.GetOrdinal("Sort")
 				Me._GUID = GartaNiaDB.SQLDataReader.GetOrdinal("GUID")
@@ -1083,6 +1084,7 @@ Namespace Model.Providers.Database
 				Me._LastEdited = GartaNiaDB.SQLDataReader.GetOrdinal("LastEdited")
 				Me._LastEditedBy = GartaNiaDB.SQLDataReader.GetOrdinal("LastEditedBy")
 				Me._LastEditedBy_Name = GartaNiaDB.SQLDataReader.GetOrdinal("LastEditedBy_Name")
+				Me._IsImageFolder = GartaNiaDB.SQLDataReader.GetOrdinal("IsImageFolder")
 				Me._ColumnView = GartaNiaDB.SQLDataReader.GetOrdinal("ColumnView")
 			End Sub
 
