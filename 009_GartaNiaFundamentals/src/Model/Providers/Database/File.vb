@@ -70,8 +70,11 @@ Namespace Model.Providers.Database
 
                                 sqlCommand.CommandType = CommandType.StoredProcedure
                                 sqlConnection.Open()
-                                sqlCommand.ExecuteNonQuery()
-                                sqlConnection.Close()
+                                Try
+                                        sqlCommand.ExecuteNonQuery()
+                                Finally
+                                        sqlConnection.Close()
+                                End Try
                         End If
                 End Sub
 
@@ -90,8 +93,11 @@ Namespace Model.Providers.Database
 
                         sqlCommand.CommandType = CommandType.StoredProcedure
                         sqlConnection.Open()
-                        sqlCommand.ExecuteNonQuery()
-                        sqlConnection.Close()
+                        Try
+                                sqlCommand.ExecuteNonQuery()
+                        Finally
+                                sqlConnection.Close()
+                        End Try
                 End Sub
 
                 ''' <summary>
@@ -109,8 +115,11 @@ Namespace Model.Providers.Database
 
                         sqlCommand.CommandType = CommandType.StoredProcedure
                         sqlConnection.Open()
-                        sqlCommand.ExecuteNonQuery()
-                        sqlConnection.Close()
+                        Try
+                                sqlCommand.ExecuteNonQuery()
+                        Finally
+                                sqlConnection.Close()
+                        End Try
                 End Sub
 
                 ''' <summary>
@@ -126,8 +135,11 @@ Namespace Model.Providers.Database
 
                         sqlCommand.CommandType = CommandType.StoredProcedure
                         sqlConnection.Open()
-                        sqlCommand.ExecuteNonQuery()
-                        sqlConnection.Close()
+                        Try
+                                sqlCommand.ExecuteNonQuery()
+                        Finally
+                                sqlConnection.Close()
+                        End Try
                 End Sub
 
                 Public Overrides Function LoadFilesByNumber(ByVal number As String, ByRef isExists As Boolean) As Fundamentals.Model.File
@@ -513,15 +525,22 @@ Namespace Model.Providers.Database
                         End If
                         sqlCommand.CommandType = CommandType.StoredProcedure
                         sqlConnection.Open()
-                        Dim dataReader As SqlDataReader = sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                        Dim dataReader As SqlDataReader = Nothing
+                        Try
+                                dataReader = sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
 
-                        ' The list is created only after the procedure has run, so an exception
-                        ' from ExecuteReader leaves the caller's list untouched.
-                        documentIds = New List(Of Integer)
-                        While dataReader.Read
-                                documentIds.Add(CInt(dataReader.Item(0)))
-                        End While
-                        sqlConnection.Close()
+                                ' The list is created only after the procedure has run, so an exception
+                                ' from ExecuteReader leaves the caller's list untouched.
+                                documentIds = New List(Of Integer)
+                                While dataReader.Read
+                                        documentIds.Add(CInt(dataReader.Item(0)))
+                                End While
+                        Finally
+                                If dataReader IsNot Nothing Then
+                                        dataReader.Close()
+                                End If
+                                sqlConnection.Close()
+                        End Try
                 End Sub
 
                 ''' <summary>
@@ -564,8 +583,11 @@ Namespace Model.Providers.Database
                         sqlCommand.CommandType = CommandType.StoredProcedure
 
                         sqlConnection.Open()
-                        sqlCommand.ExecuteNonQuery()
-                        sqlConnection.Close()
+                        Try
+                                sqlCommand.ExecuteNonQuery()
+                        Finally
+                                sqlConnection.Close()
+                        End Try
 
                         ' Runs only after a successful move, since an exception from
                         ' ExecuteNonQuery ends the method before this line.
