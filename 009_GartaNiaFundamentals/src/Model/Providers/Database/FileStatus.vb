@@ -50,9 +50,12 @@ Namespace Model.Providers.Database
             com.Parameters.Add("@FileStatusId", SqlDbType.Int).Value = fileStatusId
 
             com.CommandType = CommandType.StoredProcedure
-            con.Open()
-            com.ExecuteNonQuery()
-            con.Close()
+            Try
+                con.Open()
+                com.ExecuteNonQuery()
+            Finally
+                con.Close()
+            End Try
 
         End Sub
 
@@ -236,10 +239,12 @@ Namespace Model.Providers.Database
         End Function
 
         ''' <summary>
-        ''' These are shared by all instances, so the user-group list is reused across calls and
-        ''' across users of this process.
+        ''' These are shared by all instances, so the user-group list is reused across calls for
+        ''' the same user.
         ''' </summary>
         Private Shared Property UserGroupCache() As List(Of String) = Nothing
+        Private Shared Property CacheUserId() As Integer
+        Private Shared ReadOnly CacheLock As New Object
         Private Shared Property LoadTime() As DateTime
         Private Shared Property ReloadTime() As Integer = 10
 
@@ -269,14 +274,20 @@ Namespace Model.Providers.Database
                         file = Fundamentals.Model.File.LoadById(DatabaseProvider, fileId, False, False, True, True, False, False)
 
                         If file IsNot Nothing Then
-                            If UserGroupCache Is Nothing OrElse DateTime.Now.Subtract(LoadTime).Minutes > ReloadTime Then
-                                UserGroupCache = DatabaseProvider.User.GetUserSubGroups(DatabaseProvider.UserId)
-                            End If
+                            Dim userGroups As List(Of String)
+                            SyncLock CacheLock
+                                If UserGroupCache Is Nothing OrElse CacheUserId <> DatabaseProvider.UserId OrElse DateTime.Now.Subtract(LoadTime).TotalMinutes > ReloadTime Then
+                                    UserGroupCache = DatabaseProvider.User.GetUserSubGroups(DatabaseProvider.UserId)
+                                    CacheUserId = DatabaseProvider.UserId
+                                    LoadTime = DateTime.Now
+                                End If
+                                userGroups = UserGroupCache
+                            End SyncLock
 
                             ce = ConditionEvaluator.Create(DatabaseProvider, file, Global.GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.GetLocalOffsetHoursSummer(), Global.GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.GetLocalOffsetHoursWinter(), Nothing, Fundamentals.Model.FileStatus.GetProjectAvailabelSystemFieldList(), Fundamentals.Model.FileStatus.GetAvailabelBaseFieldTypeList(), Nothing)
                             ' The evaluator gets the shared group list itself, not a copy made
                             ' here.
-                            ce.UserGroupCache = UserGroupCache
+                            ce.UserGroupCache = userGroups
                         End If
                     End If
                 End If
@@ -310,22 +321,22 @@ Namespace Model.Providers.Database
                     ' Names are joined with semicolons, for example "Amount;Owner". The evaluator
                     ' must hold these fields before CheckCondition runs.
                     ce.Fields = Field.LoadByNameList(DatabaseProvider, String.Join(";", listOfFieldName.ToArray), Nothing)
-
-
-                    ' Walk backwards so that RemoveAt only shifts entries that were already
-                    ' checked. A forward loop would skip the status that follows each removed one.
-                    For index As Integer = FileStatuss.Count - 1 To 0 Step -1
-                        conditionCode = ExtractRuleCode(FileStatuss(index).Condition)
-                        ' A status without a condition code is never removed. Only a condition
-                        ' that evaluates to False drops a status.
-                        If Not String.IsNullOrEmpty(conditionCode) AndAlso ce IsNot Nothing Then
-                            If ce.CheckCondition(DatabaseProvider, conditionCode, Nothing) = False Then
-                                FileStatuss.RemoveAt(index)
-                            End If
-                        End If
-
-                    Next
                 End If
+
+
+                ' Walk backwards so that RemoveAt only shifts entries that were already
+                ' checked. A forward loop would skip the status that follows each removed one.
+                For index As Integer = FileStatuss.Count - 1 To 0 Step -1
+                    conditionCode = ExtractRuleCode(FileStatuss(index).Condition)
+                    ' A status without a condition code is never removed. Only a condition
+                    ' that evaluates to False drops a status.
+                    If Not String.IsNullOrEmpty(conditionCode) AndAlso ce IsNot Nothing Then
+                        If ce.CheckCondition(DatabaseProvider, conditionCode, Nothing) = False Then
+                            FileStatuss.RemoveAt(index)
+                        End If
+                    End If
+
+                Next
             Finally
                 If dr IsNot Nothing Then
                     dr.Close()
@@ -456,9 +467,12 @@ Namespace Model.Providers.Database
 
             com.Parameters.Add("@fileStatusPropertyId", SqlDbType.Int).Value = CInt(fileStatusPropertyId)
             com.CommandType = CommandType.StoredProcedure
-            con.Open()
-            com.ExecuteNonQuery()
-            con.Close()
+            Try
+                con.Open()
+                com.ExecuteNonQuery()
+            Finally
+                con.Close()
+            End Try
 
         End Sub
 
