@@ -67,8 +67,13 @@ Namespace Model.Providers.Database
       cn.Open()
 
       ' CloseConnection ties the connection's lifetime to the returned reader. The caller must
-      ' close the reader, because cn is never closed here.
-      Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      ' close the reader, because cn is closed here only when execution fails.
+      Try
+        Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        cn.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
@@ -106,7 +111,12 @@ Namespace Model.Providers.Database
       command.Parameters.Add("@fileStatusPropertyId", SqlDbType.Int).Value = FileStatusPropertyId
       command.CommandType = CommandType.StoredProcedure
       cn.Open()
-      Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        cn.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
