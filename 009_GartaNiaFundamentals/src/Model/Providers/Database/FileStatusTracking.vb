@@ -27,9 +27,11 @@ Namespace Model.Providers.Database
             Dim result As New Model.GartaNiaObjectList(Of Fundamentals.Model.FileStatusTracking)
 
             Dim dr As FileStatusTrackingLoadByFileId = Nothing
+            Dim reader As SqlDataReader = Nothing
             Try
 
-                dr = New FileStatusTrackingLoadByFileId(FileStatusTrackingLoadByFileId_DR(fileId))
+                reader = FileStatusTrackingLoadByFileId_DR(fileId)
+                dr = New FileStatusTrackingLoadByFileId(reader)
                 Do While dr.Read()
                     Dim objectData As New Fundamentals.Model.FileStatusTracking(DatabaseProvider)
                     FillProperties(objectData, dr)
@@ -40,6 +42,7 @@ Namespace Model.Providers.Database
                 ' Closing the reader also closes its connection, including when a row fails to
                 ' load partway through.
                 If Not dr Is Nothing Then dr.Close()
+                If dr Is Nothing AndAlso Not reader Is Nothing Then reader.Close()
             End Try
 
             Return result
@@ -64,10 +67,15 @@ Namespace Model.Providers.Database
 
             dbCommand.CommandType = System.Data.CommandType.StoredProcedure
 
-            db.Open()
-            ' CloseConnection ties the connection's lifetime to the reader, so closing the reader
-            ' also closes the connection.
-            Return dbCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                db.Open()
+                ' CloseConnection ties the connection's lifetime to the reader, so closing the reader
+                ' also closes the connection.
+                Return dbCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                db.Close()
+                Throw
+            End Try
         End Function
 
         Private Class FileStatusTrackingLoadByFileId
