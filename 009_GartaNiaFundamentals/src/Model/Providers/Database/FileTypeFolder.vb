@@ -51,11 +51,13 @@ Namespace Model.Providers.Database
       cmd.Parameters.Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.UserId
       cmd.CommandType = CommandType.StoredProcedure
 
-      cn.Open()
+      Try
+        cn.Open()
 
-      cmd.ExecuteNonQuery()
-
-      cn.Close()
+        cmd.ExecuteNonQuery()
+      Finally
+        cn.Close()
+      End Try
     End Sub
 
     ''' <summary>
@@ -159,10 +161,14 @@ Namespace Model.Providers.Database
       cmd.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
       cmd.CommandType = CommandType.StoredProcedure
 
-      cn.Open()
-      cmd.ExecuteNonQuery()
-      Dim id As Integer = CType(cmd.Parameters("@ReturnId").Value, Integer)
-      cn.Close()
+      Dim id As Integer
+      Try
+        cn.Open()
+        cmd.ExecuteNonQuery()
+        id = CType(cmd.Parameters("@ReturnId").Value, Integer)
+      Finally
+        cn.Close()
+      End Try
 
       Return id
     End Function
@@ -219,7 +225,12 @@ Namespace Model.Providers.Database
       cmd.CommandType = CommandType.StoredProcedure
 
       cn.Open()
-      Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        cn.Close()
+        Throw
+      End Try
     End Function
 
     Private Function FileTypeFolderLoadByParentId(parentId As Integer, parentType As NodeType) As SqlDataReader
@@ -230,7 +241,12 @@ Namespace Model.Providers.Database
       cmd.CommandType = CommandType.StoredProcedure
 
       cn.Open()
-      Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        cn.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
