@@ -48,12 +48,15 @@ Namespace Model.Providers.Database
             dbCommand.CommandType = CommandType.StoredProcedure
 
             Dim returnValue As Integer
-            dbConnection.Open()
-            dbCommand.ExecuteNonQuery()
-            ' The return value is only filled in after the procedure has finished running, so it
-            ' must be read after ExecuteNonQuery.
-            returnValue = CInt(dbCommand.Parameters("@ReturnId").Value)
-            dbConnection.Close()
+            Try
+                dbConnection.Open()
+                dbCommand.ExecuteNonQuery()
+                ' The return value is only filled in after the procedure has finished running, so it
+                ' must be read after ExecuteNonQuery.
+                returnValue = CInt(dbCommand.Parameters("@ReturnId").Value)
+            Finally
+                dbConnection.Close()
+            End Try
             Return returnValue
         End Function
 
@@ -70,9 +73,12 @@ Namespace Model.Providers.Database
             dbCommand.Parameters.Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.UserId
             dbCommand.CommandType = CommandType.StoredProcedure
 
-            dbConnection.Open()
-            dbCommand.ExecuteNonQuery()
-            dbConnection.Close()
+            Try
+                dbConnection.Open()
+                dbCommand.ExecuteNonQuery()
+            Finally
+                dbConnection.Close()
+            End Try
         End Sub
 
 #End Region
