@@ -38,8 +38,11 @@ Public Class FormData
         Command.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
         Command.CommandType = CommandType.StoredProcedure
         connection.Open()
-        Command.ExecuteNonQuery()
-        connection.Close()
+        Try
+            Command.ExecuteNonQuery()
+        Finally
+            connection.Close()
+        End Try
         ' The integer return value is converted to Boolean: 0 gives False, and any other value,
         ' such as 1 or -1, gives True.
         Dim result As Boolean = Command.Parameters("@ReturnId").Value
@@ -53,8 +56,11 @@ Public Class FormData
         Command.Parameters.Add("@formDataId", SqlDbType.Int).Value = formDataId
         Command.CommandType = CommandType.StoredProcedure
         connection.Open()
-        Command.ExecuteNonQuery()
-        connection.Close()
+        Try
+            Command.ExecuteNonQuery()
+        Finally
+            connection.Close()
+        End Try
     End Sub
 
 
@@ -125,8 +131,11 @@ Public Class FormData
         sqlCommand.Parameters.Add("@NewParentType", SqlDbType.Int).Value = CInt(moveToNodeType)
         sqlCommand.CommandType = CommandType.StoredProcedure
         sqlConnection.Open()
-        sqlCommand.ExecuteNonQuery()
-        sqlConnection.Close()
+        Try
+            sqlCommand.ExecuteNonQuery()
+        Finally
+            sqlConnection.Close()
+        End Try
     End Sub
 
     ''' <summary>
@@ -152,8 +161,11 @@ Public Class FormData
         End With
         Command.CommandType = CommandType.StoredProcedure
         connection.Open()
-        Command.ExecuteNonQuery()
-        connection.Close()
+        Try
+            Command.ExecuteNonQuery()
+        Finally
+            connection.Close()
+        End Try
         ' The id must be written back before SaveList. On a first save the parts are attached to
         ' the new id, not to the id that was passed in.
         formData.FormDataId = Command.Parameters("@ReturnId").Value
@@ -180,8 +192,11 @@ Public Class FormData
         End With
         Command.CommandType = CommandType.StoredProcedure
         connection.Open()
-        Command.ExecuteNonQuery()
-        connection.Close()
+        Try
+            Command.ExecuteNonQuery()
+        Finally
+            connection.Close()
+        End Try
         Return Command.Parameters("@ReturnId").Value
     End Function
 
