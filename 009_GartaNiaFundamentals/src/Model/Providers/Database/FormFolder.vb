@@ -41,9 +41,12 @@ Namespace Model.Providers.Database
             ' performed it.
             SQLCmd.Parameters.Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.CurrentUser.UserId
             SQLCmd.CommandType = CommandType.StoredProcedure
-            DB.Open()
-            SQLCmd.ExecuteNonQuery()
-            DB.Close()
+            Try
+                DB.Open()
+                SQLCmd.ExecuteNonQuery()
+            Finally
+                DB.Close()
+            End Try
 
         End Sub
 
@@ -149,9 +152,12 @@ Namespace Model.Providers.Database
             sqlCmd.Parameters.Add("@NewParentType", SqlDbType.Int).Value = CInt(moveToNodeType)
             sqlCmd.CommandType = CommandType.StoredProcedure
 
-            db.Open()
-            sqlCmd.ExecuteNonQuery()
-            db.Close()
+            Try
+                db.Open()
+                sqlCmd.ExecuteNonQuery()
+            Finally
+                db.Close()
+            End Try
 
             ' Usage is logged against the destination only after the move succeeds. If
             ' ExecuteNonQuery throws, this line is never reached.
@@ -182,9 +188,12 @@ Namespace Model.Providers.Database
             End With
 
             SQLCmd.CommandType = CommandType.StoredProcedure
-            DB.Open()
-            SQLCmd.ExecuteNonQuery()
-            DB.Close()
+            Try
+                DB.Open()
+                SQLCmd.ExecuteNonQuery()
+            Finally
+                DB.Close()
+            End Try
 
             Return CInt(SQLCmd.Parameters("@ReturnId").Value)
         End Function
