@@ -58,8 +58,11 @@ Namespace Model.Providers.Database
         command.CommandType = CommandType.StoredProcedure
 
         connection.Open()
-        command.ExecuteNonQuery()
-        connection.Close()
+        Try
+          command.ExecuteNonQuery()
+        Finally
+          connection.Close()
+        End Try
 
         ' The stored procedure's integer return value is read here, after the call has completed.
         ' Any nonzero value gives True and zero gives False.
@@ -80,8 +83,11 @@ Namespace Model.Providers.Database
         command.CommandType = CommandType.StoredProcedure
 
         connection.Open()
-        command.ExecuteNonQuery()
-        connection.Close()
+        Try
+          command.ExecuteNonQuery()
+        Finally
+          connection.Close()
+        End Try
 
         Return CType(command.Parameters("@ReturnId").Value, Boolean)
       Else
@@ -101,8 +107,11 @@ Namespace Model.Providers.Database
         command.CommandType = CommandType.StoredProcedure
 
         connection.Open()
-        command.ExecuteNonQuery()
-        connection.Close()
+        Try
+          command.ExecuteNonQuery()
+        Finally
+          connection.Close()
+        End Try
 
         Return CType(command.Parameters("@ReturnId").Value, Boolean)
       Else
@@ -152,7 +161,12 @@ Namespace Model.Providers.Database
       connection.Open()
       ' CloseConnection ties the connection's lifetime to the reader, so the caller must close the
       ' reader or the connection stays open.
-      Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        connection.Close()
+        Throw
+      End Try
     End Function
 #End Region
 
