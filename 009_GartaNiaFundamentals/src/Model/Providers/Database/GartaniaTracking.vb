@@ -191,7 +191,12 @@ Namespace Model.Providers.Database
       cm.Parameters.Add("@GartaniaTrackingId", SqlDbType.Int).Value = id
       cm.CommandType = CommandType.StoredProcedure
       cn.Open()
-      Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        cn.Close()
+        Throw
+      End Try
     End Function
 
     Private Function GartaniaTrackingLoadByUserId_DR(userId As Integer) As SqlClient.SqlDataReader
@@ -201,7 +206,12 @@ Namespace Model.Providers.Database
       cm.Parameters.Add("@UserId", SqlDbType.Int).Value = userId
       cm.CommandType = CommandType.StoredProcedure
       cn.Open()
-      Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        cn.Close()
+        Throw
+      End Try
     End Function
 
     Private Function GartaniaTrackingLoadAll_DR() As SqlClient.SqlDataReader
@@ -210,7 +220,12 @@ Namespace Model.Providers.Database
       Dim cm As SqlClient.SqlCommand = New SqlClient.SqlCommand(SP, cn)
       cm.CommandType = CommandType.StoredProcedure
       cn.Open()
-      Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        cn.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
