@@ -74,7 +74,12 @@ Namespace Model.Providers.Database
 
             connection.Open()
 
-            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connection.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -92,9 +97,12 @@ Namespace Model.Providers.Database
             command.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
             command.CommandType = CommandType.StoredProcedure
 
-            connection.Open()
-            command.ExecuteNonQuery()
-            connection.Close()
+            Try
+                connection.Open()
+                command.ExecuteNonQuery()
+            Finally
+                connection.Close()
+            End Try
 
             ' Return values are filled in when ExecuteNonQuery finishes, so reading this one after
             ' the connection is closed still works.
