@@ -142,9 +142,12 @@ Namespace Model.Providers.Database
             command.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
             command.CommandType = CommandType.StoredProcedure
 
-            connection.Open()
-            command.ExecuteNonQuery()
-            connection.Close()
+            Try
+                connection.Open()
+                command.ExecuteNonQuery()
+            Finally
+                connection.Close()
+            End Try
 
             ' The return value was set when ExecuteNonQuery finished, so it can be read after
             ' Close. Non-zero converts to True and zero to False.
