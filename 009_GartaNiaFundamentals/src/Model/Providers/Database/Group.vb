@@ -69,7 +69,12 @@ Namespace Model.Providers.Database
 			' CommandBehavior.CloseConnection gives the reader ownership of the connection, so
 			' closing the reader also closes the connection. The caller must close the reader, and
 			' every loader in this class does so in its Finally block.
-			Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				cn.Close()
+				Throw
+			End Try
 		End Function
 
 		Private Sub FillProperties(ByVal ObjectData As GartaNia.Fundamentals.Model.Users.Group, ByVal dr As UserGroupSearchUsingSearchService)
@@ -186,9 +191,11 @@ Namespace Model.Providers.Database
 		Public Overrides Function LoadById(groupId As Integer) As GartaNia.Fundamentals.Model.Users.Group
 			Dim ObjectData As GartaNia.Fundamentals.Model.Users.Group = Nothing
 			Dim dr As SelectById
+			Dim reader As SqlClient.SqlDataReader = Nothing
 
 			Try
-				dr = New SelectById(Me.SelectById_DR(groupId))
+				reader = Me.SelectById_DR(groupId)
+				dr = New SelectById(reader)
 				' Only the first row is read and any further rows are ignored. The function
 				' returns Nothing when the procedure yields no row.
 				If dr.Read() Then
@@ -198,6 +205,8 @@ Namespace Model.Providers.Database
 			Finally
 				If dr IsNot Nothing Then
 					dr.Close()
+				ElseIf reader IsNot Nothing Then
+					reader.Close()
 				End If
 			End Try
 
@@ -477,8 +486,8 @@ Namespace Model.Providers.Database
 		End Sub
 
 		''' <summary>
-		''' The connection is opened here and the reader comes back still open. The connection is
-		''' released only when the caller closes that reader.
+		''' The connection is opened here and the reader comes back still open. Once the reader is
+		''' returned, the connection is released only when the caller closes that reader.
 		''' </summary>
 		Private Function SelectById_DR(groupId As Integer) As SqlClient.SqlDataReader
 			Dim cn = New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
@@ -486,7 +495,12 @@ Namespace Model.Providers.Database
 			cm.Parameters.Add("@Id", SqlDbType.Int).Value = groupId
 			cm.CommandType = CommandType.StoredProcedure
 			cn.Open()
-			Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				cn.Close()
+				Throw
+			End Try
 		End Function
 
 		Private Function SelectAllUsersGroup_DR() As SqlClient.SqlDataReader
@@ -494,7 +508,12 @@ Namespace Model.Providers.Database
 			Dim cm As New SqlClient.SqlCommand("Group_SelectAllUsersGroup", cn)
 			cm.CommandType = CommandType.StoredProcedure
 			cn.Open()
-			Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				cn.Close()
+				Throw
+			End Try
 		End Function
 
 		Private Function SelectByUserId_DR(ByVal UserId As Integer) As SqlClient.SqlDataReader
@@ -503,7 +522,12 @@ Namespace Model.Providers.Database
 			cm.Parameters.Add("@UserId", SqlDbType.Int).Value = UserId
 			cm.CommandType = CommandType.StoredProcedure
 			cn.Open()
-			Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				cn.Close()
+				Throw
+			End Try
 		End Function
 
 		Private Function UserGroupLoadAll_DR() As SqlClient.SqlDataReader
@@ -511,7 +535,12 @@ Namespace Model.Providers.Database
 			Dim cm As New SqlClient.SqlCommand("Group_SelectAll", cn)
 			cm.CommandType = CommandType.StoredProcedure
 			cn.Open()
-			Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				cn.Close()
+				Throw
+			End Try
 		End Function
 
 		Private Function LoadByIdList_DR(groupIdList As String) As SqlClient.SqlDataReader
@@ -520,7 +549,12 @@ Namespace Model.Providers.Database
 			cm.Parameters.Add("@IdList", SqlDbType.NVarChar).Value = groupIdList
 			cm.CommandType = CommandType.StoredProcedure
 			cn.Open()
-			Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				cn.Close()
+				Throw
+			End Try
 		End Function
 
 		Private Function LoadWithChildrenByIdList_DR(groupIdList As String) As SqlClient.SqlDataReader
@@ -529,7 +563,12 @@ Namespace Model.Providers.Database
 			cm.Parameters.Add("@IdList", SqlDbType.NVarChar).Value = groupIdList
 			cm.CommandType = CommandType.StoredProcedure
 			cn.Open()
-			Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				cn.Close()
+				Throw
+			End Try
 		End Function
 
 		Private Function GroupLoadNeedIndexing_DR() As SqlClient.SqlDataReader
@@ -537,7 +576,12 @@ Namespace Model.Providers.Database
 			Dim cm As New SqlClient.SqlCommand("dtSearch_NeedsIndexingGroups", cn)
 			cm.CommandType = CommandType.StoredProcedure
 			cn.Open()
-			Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				cn.Close()
+				Throw
+			End Try
 		End Function
 
 		''' <summary>
@@ -588,7 +632,12 @@ Namespace Model.Providers.Database
 			Dim cm As New SqlClient.SqlCommand("Group_LoadAllEntraId", cn)
 			cm.CommandType = CommandType.StoredProcedure
 			cn.Open()
-			Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				cn.Close()
+				Throw
+			End Try
 		End Function
 
 		Public Overrides Function CheckUserIsMemberGoupOrSubGroup(userId As Integer, groupId As Integer) As Boolean
@@ -647,9 +696,12 @@ Namespace Model.Providers.Database
 			' Provider.UserId. If CurrentUser is Nothing, this line throws a
 			' NullReferenceException before anything is sent.
 			cm.Parameters.Add("@CurrentUserId", SqlDbType.Int).Value = Me.DatabaseProvider.CurrentUser.UserId
-			cn.Open()
-			cm.ExecuteNonQuery()
-			cn.Close()
+			Try
+				cn.Open()
+				cm.ExecuteNonQuery()
+			Finally
+				cn.Close()
+			End Try
 			' Returns True whenever the procedure did not throw. No result from User_AddToGroup is
 			' read.
 			Return True
@@ -663,9 +715,12 @@ Namespace Model.Providers.Database
 			' As in AddUser, the acting user comes from CurrentUser, so CurrentUser must not be
 			' Nothing.
 			cm.Parameters.Add("@CurrentUserId", SqlDbType.Int).Value = Me.DatabaseProvider.CurrentUser.UserId
-			cn.Open()
-			cm.ExecuteNonQuery()
-			cn.Close()
+			Try
+				cn.Open()
+				cm.ExecuteNonQuery()
+			Finally
+				cn.Close()
+			End Try
 		End Sub
 
 		''' <summary>
@@ -680,9 +735,12 @@ Namespace Model.Providers.Database
 			' The acting user for the delete is Provider.UserId, not CurrentUser.
 			cm.Parameters.Add("@UserId", SqlDbType.Int).Value = Me.DatabaseProvider.UserId
 			cm.CommandType = CommandType.StoredProcedure
-			cn.Open()
-			cm.ExecuteNonQuery()
-			cn.Close()
+			Try
+				cn.Open()
+				cm.ExecuteNonQuery()
+			Finally
+				cn.Close()
+			End Try
 		End Sub
 
 		Public Overrides Function InUse(groupId As Integer) As Enums.UseStatus
@@ -709,12 +767,15 @@ Namespace Model.Providers.Database
 			Dim cn = New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
 			Dim cm As New SqlClient.SqlCommand("Group_CheckName", cn)
 			cm.Parameters.Add("@Id", SqlDbType.Int).Value = id
-			cm.Parameters.Add("@name", SqlDbType.NVarChar, 30).Value = name
+			cm.Parameters.Add("@name", SqlDbType.NVarChar, 100).Value = name
 			cm.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
 			cm.CommandType = CommandType.StoredProcedure
-			cn.Open()
-			cm.ExecuteNonQuery()
-			cn.Close()
+			Try
+				cn.Open()
+				cm.ExecuteNonQuery()
+			Finally
+				cn.Close()
+			End Try
 			Dim returnValue As Boolean
 			' A nonzero RETURN value from Group_CheckName becomes True and zero becomes False. The
 			' value was captured before Close, so reading it afterwards is valid.
@@ -757,7 +818,12 @@ Namespace Model.Providers.Database
 			cm.Parameters.Add("@GroupId", SqlDbType.Int).Value = groupId
 			cm.CommandType = CommandType.StoredProcedure
 			cn.Open()
-			Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				cn.Close()
+				Throw
+			End Try
 		End Function
 
 		''' <summary>
@@ -942,9 +1008,12 @@ Namespace Model.Providers.Database
 			Dim cm As New SqlClient.SqlCommand("Group_RemoveADGroup", cn)
 			cm.Parameters.Add("@Id", SqlDbType.Int).Value = groupId
 			cm.CommandType = CommandType.StoredProcedure
-			cn.Open()
-			cm.ExecuteNonQuery()
-			cn.Close()
+			Try
+				cn.Open()
+				cm.ExecuteNonQuery()
+			Finally
+				cn.Close()
+			End Try
 		End Sub
 
 		Public Overrides Function LoadOrganizationalUnitsForCurrentUser() As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Users.Group)
@@ -997,7 +1066,12 @@ Namespace Model.Providers.Database
 			cm.Parameters.Add("@UserId", SqlDbType.Int).Value = Me.DatabaseProvider.UserId
 			cm.CommandType = CommandType.StoredProcedure
 			cn.Open()
-			Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				cn.Close()
+				Throw
+			End Try
 		End Function
 
 		Public Overrides Function LoadDepartmentGroupsByUserId(userId As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Users.Group)
@@ -1052,7 +1126,12 @@ Namespace Model.Providers.Database
 			cm.Parameters.Add("@UserId", SqlDbType.Int).Value = userId
 			cm.CommandType = CommandType.StoredProcedure
 			cn.Open()
-			Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				cn.Close()
+				Throw
+			End Try
 		End Function
 
 		Public Overrides Function LoadAllDepartmentGroups() As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Users.Group)
@@ -1104,7 +1183,12 @@ Namespace Model.Providers.Database
 			Dim cm As New SqlClient.SqlCommand("Group_LoadAllDepartmentGroups", cn)
 			cm.CommandType = CommandType.StoredProcedure
 			cn.Open()
-			Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				cn.Close()
+				Throw
+			End Try
 		End Function
 
 		Public Overrides Function LoadGroupsByUserIdWithParents(userId As Integer) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Users.Group)
@@ -1134,7 +1218,12 @@ Namespace Model.Providers.Database
 			cm.Parameters.Add("@UserId", SqlDbType.Int).Value = UserId
 			cm.CommandType = CommandType.StoredProcedure
 			cn.Open()
-			Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				cn.Close()
+				Throw
+			End Try
 		End Function
 
 		''' <summary>
