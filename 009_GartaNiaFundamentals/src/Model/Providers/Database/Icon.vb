@@ -441,11 +441,14 @@ Namespace Model.Providers.Database
 
             cm.CommandType = Data.CommandType.StoredProcedure
 
-            cn.Open()
-            cm.ExecuteNonQuery()
-            ' The return value is filled in once ExecuteNonQuery completes, so reading it after
-            ' Close is valid.
-            cn.Close()
+            Try
+                cn.Open()
+                cm.ExecuteNonQuery()
+            Finally
+                ' The return value is filled in once ExecuteNonQuery completes, so reading it after
+                ' Close is valid.
+                cn.Close()
+            End Try
 
             returnId = CInt(cm.Parameters("@ReturnId").Value)
             ' After this the object carries the returned id. An icon saved with IconId 0 therefore
@@ -575,9 +578,12 @@ Namespace Model.Providers.Database
             cm.Parameters.Add("@Id", Data.SqlDbType.Int).Value = iconId
             cm.CommandType = Data.CommandType.StoredProcedure
 
-            cn.Open()
-            cm.ExecuteNonQuery()
-            cn.Close()
+            Try
+                cn.Open()
+                cm.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
         End Sub
 
 #End Region
@@ -592,9 +598,12 @@ Namespace Model.Providers.Database
             cm.Parameters.Add("@NewParentId", Data.SqlDbType.Int).Value = moveToId
             cm.CommandType = Data.CommandType.StoredProcedure
 
-            cn.Open()
-            cm.ExecuteNonQuery()
-            cn.Close()
+            Try
+                cn.Open()
+                cm.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
         End Sub
 
 #End Region
