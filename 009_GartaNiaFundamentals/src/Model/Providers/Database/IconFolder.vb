@@ -93,7 +93,12 @@ Namespace Model.Providers.Database
             cm.CommandType = System.Data.CommandType.StoredProcedure
             cn.Open()
 
-            Return cm.ExecuteReader(System.Data.CommandBehavior.CloseConnection)
+            Try
+                Return cm.ExecuteReader(System.Data.CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
 
         End Function
 
@@ -187,7 +192,12 @@ Namespace Model.Providers.Database
             cm.CommandType = System.Data.CommandType.StoredProcedure
             cn.Open()
 
-            Return cm.ExecuteReader(System.Data.CommandBehavior.CloseConnection)
+            Try
+                Return cm.ExecuteReader(System.Data.CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
 
         End Function
 
@@ -255,8 +265,11 @@ Namespace Model.Providers.Database
             cm.CommandType = System.Data.CommandType.StoredProcedure
 
             cn.Open()
-            cm.ExecuteNonQuery()
-            cn.Close()
+            Try
+                cm.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
 
             ' The return value is available once ExecuteNonQuery completes, so reading it after
             ' Close is valid.
@@ -307,8 +320,11 @@ Namespace Model.Providers.Database
             cm.CommandType = Data.CommandType.StoredProcedure
 
             cn.Open()
-            cm.ExecuteNonQuery()
-            cn.Close()
+            Try
+                cm.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
         End Sub
 
 #End Region
