@@ -50,10 +50,14 @@ Public Class ImageRule
 		dbCommand.CommandType = CommandType.StoredProcedure
 
 		'Execute the story procedure
-		dbConnection.Open()
-		dbCommand.ExecuteNonQuery()
-		dbConnection.Close()
-		dbConnection.Dispose()
+		Try
+			dbConnection.Open()
+			dbCommand.ExecuteNonQuery()
+		Finally
+			dbConnection.Close()
+			dbConnection.Dispose()
+			dbCommand.Dispose()
+		End Try
 
 		' The id returned is the metadata type that was sent, not the procedure's return value.
 		Return CInt(imageRule.ImageMetadataType)
@@ -93,9 +97,14 @@ Public Class ImageRule
 
 		dbCommand.CommandType = CommandType.StoredProcedure
 
-		dbConnection.Open()
-		dbCommand.ExecuteNonQuery()
-		dbConnection.Close()
+		Try
+			dbConnection.Open()
+			dbCommand.ExecuteNonQuery()
+		Finally
+			dbConnection.Close()
+			dbConnection.Dispose()
+			dbCommand.Dispose()
+		End Try
 
 	End Sub
 
