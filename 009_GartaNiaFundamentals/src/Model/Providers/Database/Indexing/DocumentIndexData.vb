@@ -38,10 +38,13 @@ Public Class DocumentIndexData
 		End With
 
 		dbCommand.CommandType = CommandType.StoredProcedure
-		dbConnection.Open()
-		dbCommand.ExecuteNonQuery()
-		dbConnection.Close()
-		dbConnection.Dispose()
+		Try
+			dbConnection.Open()
+			dbCommand.ExecuteNonQuery()
+		Finally
+			dbConnection.Close()
+			dbConnection.Dispose()
+		End Try
 
 	End Sub
 
@@ -173,10 +176,13 @@ Public Class DocumentIndexData
 		End With
 
 		dbCommand.CommandType = CommandType.StoredProcedure
-		dbConnection.Open()
-		dbCommand.ExecuteNonQuery()
-		dbConnection.Close()
-		dbConnection.Dispose()
+		Try
+			dbConnection.Open()
+			dbCommand.ExecuteNonQuery()
+		Finally
+			dbConnection.Close()
+			dbConnection.Dispose()
+		End Try
 	End Sub
 
 
@@ -193,10 +199,13 @@ Public Class DocumentIndexData
 		End With
 
 		dbCommand.CommandType = CommandType.StoredProcedure
-		dbConnection.Open()
-		dbCommand.ExecuteNonQuery()
-		dbConnection.Close()
-		dbConnection.Dispose()
+		Try
+			dbConnection.Open()
+			dbCommand.ExecuteNonQuery()
+		Finally
+			dbConnection.Close()
+			dbConnection.Dispose()
+		End Try
 
 	End Sub
 #End Region
