@@ -37,10 +37,13 @@ Public Class DocumentIndexError
 		End With
 
 		dbCommand.CommandType = CommandType.StoredProcedure
-		dbConnection.Open()
-		dbCommand.ExecuteNonQuery()
-		dbConnection.Close()
-		dbConnection.Dispose()
+		Try
+			dbConnection.Open()
+			dbCommand.ExecuteNonQuery()
+		Finally
+			dbConnection.Close()
+			dbConnection.Dispose()
+		End Try
 	End Sub
 
 	Public Overrides Sub SaveDocumentImageError(documentIndexError As Fundamentals.Model.Indexing.DocumentIndexError)
@@ -54,10 +57,13 @@ Public Class DocumentIndexError
 		End With
 
 		dbCommand.CommandType = CommandType.StoredProcedure
-		dbConnection.Open()
-		dbCommand.ExecuteNonQuery()
-		dbConnection.Close()
-		dbConnection.Dispose()
+		Try
+			dbConnection.Open()
+			dbCommand.ExecuteNonQuery()
+		Finally
+			dbConnection.Close()
+			dbConnection.Dispose()
+		End Try
 	End Sub
 #End Region
 
