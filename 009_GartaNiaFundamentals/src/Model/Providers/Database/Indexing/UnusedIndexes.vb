@@ -85,7 +85,12 @@ Namespace Model.Providers.Database.Indexing
             cn.Open()
             ' CommandBehavior.CloseConnection ties the connection's lifetime to the reader, so the
             ' connection stays open until the caller closes the returned reader.
-            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
 
         Private Sub IndexUsageSetSent_DR(indexName As String,
