@@ -106,7 +106,12 @@ Namespace Model.Providers.Database
             ' CloseConnection ties the connection's lifetime to the reader. Without it the
             ' connection would stay open after the reader is closed, because nothing else keeps a
             ' reference to cn.
-            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Dispose()
+                Throw
+            End Try
 
         End Function
 
@@ -301,7 +306,12 @@ Namespace Model.Providers.Database
 
             cn.Open()
 
-            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Dispose()
+                Throw
+            End Try
 
         End Function
 
@@ -462,7 +472,12 @@ Namespace Model.Providers.Database
 
             cn.Open()
 
-            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Dispose()
+                Throw
+            End Try
 
 
         End Function
@@ -606,9 +621,14 @@ Namespace Model.Providers.Database
 
             cm.CommandType = CommandType.StoredProcedure
 
-            cn.Open()
+            Try
+                cn.Open()
 
-            cm.ExecuteNonQuery()
+                cm.ExecuteNonQuery()
+            Catch
+                cn.Dispose()
+                Throw
+            End Try
 
             ' Return-value parameters are filled once ExecuteNonQuery completes, so they can still
             ' be read after the connection is closed.
@@ -645,9 +665,14 @@ Namespace Model.Providers.Database
 
             cm.CommandType = CommandType.StoredProcedure
 
-            cn.Open()
+            Try
+                cn.Open()
 
-            cm.ExecuteNonQuery()
+                cm.ExecuteNonQuery()
+            Catch
+                cn.Dispose()
+                Throw
+            End Try
 
             cn.Close()
 
@@ -683,9 +708,14 @@ Namespace Model.Providers.Database
 
             cm.CommandType = CommandType.StoredProcedure
 
-            cn.Open()
+            Try
+                cn.Open()
 
-            cm.ExecuteNonQuery()
+                cm.ExecuteNonQuery()
+            Catch
+                cn.Dispose()
+                Throw
+            End Try
 
             cn.Close()
 
@@ -757,7 +787,12 @@ Namespace Model.Providers.Database
 
             cn.Open()
 
-            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Dispose()
+                Throw
+            End Try
 
         End Function
 
