@@ -78,10 +78,20 @@ Namespace Model.Providers.Database
 
             cm.CommandType = CommandType.StoredProcedure
 
-            cn.Open()
+            Try
 
-            ' The caller owns the returned reader and, through it, the connection.
-            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+                cn.Open()
+
+                ' The caller owns the returned reader and, through it, the connection.
+                Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+
+            Catch
+
+                cm.Dispose()
+                cn.Dispose()
+                Throw
+
+            End Try
 
         End Function
 
