@@ -82,9 +82,12 @@ Public Class Instance
             End With
 
             cm.CommandType = CommandType.StoredProcedure
-            cn.Open()
-            cm.ExecuteNonQuery()
-            cn.Close()
+            Try
+                cn.Open()
+                cm.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
 
             ' The id comes back as the procedure's RETURN value. SqlClient fills that in once
             ' ExecuteNonQuery completes, so it can still be read after the connection is closed.
