@@ -88,10 +88,15 @@ Namespace Model.Providers.Database.Integration
 			Command.CommandType = CommandType.StoredProcedure
 			Command.Parameters.Add("@AutomaticFileCreationId", SqlDbType.Int).Value = automaticFileCreationId
 			Command.Parameters.Add("@UserId", SqlDbType.NVarChar).Value = DatabaseProvider.UserId
-			Connection.Open()
-			' With CloseConnection, the connection stays open as long as the reader and closes
-			' only when the reader is closed. Each caller closes the reader in its Finally block.
-			Return Command.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Connection.Open()
+				' With CloseConnection, the connection stays open as long as the reader and closes
+				' only when the reader is closed. Each caller closes the reader in its Finally block.
+				Return Command.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				Connection.Close()
+				Throw
+			End Try
 		End Function
 
 		Public Overrides Function LoadByName(name As String) As Model.Integration.AutomaticFileCreation
@@ -136,8 +141,13 @@ Namespace Model.Providers.Database.Integration
 			Command.CommandType = CommandType.StoredProcedure
 			Command.Parameters.Add("@Name", SqlDbType.NVarChar, 100).Value = name
 			Command.Parameters.Add("@UserId", SqlDbType.NVarChar).Value = DatabaseProvider.UserId
-			Connection.Open()
-			Return Command.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Connection.Open()
+				Return Command.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				Connection.Close()
+				Throw
+			End Try
 		End Function
 
 		''' <summary>
@@ -187,8 +197,13 @@ Namespace Model.Providers.Database.Integration
 			' read when the command executes.
 			Command.Parameters.Add("@UserId", SqlDbType.NVarChar).Value = DatabaseProvider.UserId
 			Command.CommandType = CommandType.StoredProcedure
-			Connection.Open()
-			Return Command.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Connection.Open()
+				Return Command.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				Connection.Close()
+				Throw
+			End Try
 		End Function
 
 		''' <summary>
@@ -252,9 +267,12 @@ Namespace Model.Providers.Database.Integration
 			Command.Parameters.Add("@Name", SqlDbType.NVarChar, 100).Value = name
 			Command.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
 			Command.CommandType = CommandType.StoredProcedure
-			Connection.Open()
-			Command.ExecuteNonQuery()
-			Connection.Close()
+			Try
+				Connection.Open()
+				Command.ExecuteNonQuery()
+			Finally
+				Connection.Close()
+			End Try
 			' CType turns the returned integer into a Boolean: zero gives False and any other
 			' value gives True. Output values are set once ExecuteNonQuery returns, so reading it
 			' after Close still works.
