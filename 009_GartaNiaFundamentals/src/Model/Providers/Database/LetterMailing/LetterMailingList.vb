@@ -354,9 +354,12 @@ Namespace Model.Providers.Database.LetterMailing
             cmd.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
 
             cmd.CommandType = CommandType.StoredProcedure
-            connection.Open()
-            cmd.ExecuteNonQuery()
-            connection.Close()
+            Try
+                connection.Open()
+                cmd.ExecuteNonQuery()
+            Finally
+                connection.Close()
+            End Try
 
             ' Any nonzero return value becomes True and zero becomes False.
             CheckName = CBool(cmd.Parameters("@ReturnId").Value)
