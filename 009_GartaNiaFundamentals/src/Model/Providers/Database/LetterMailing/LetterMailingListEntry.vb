@@ -263,7 +263,12 @@ Namespace Model.Providers.Database.LetterMailing
       comm.CommandType = CommandType.StoredProcedure
 
       conn.Open()
-      Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        conn.Close()
+        Throw
+      End Try
     End Function
 
 #End Region
@@ -385,7 +390,12 @@ Namespace Model.Providers.Database.LetterMailing
       comm.CommandType = CommandType.StoredProcedure
 
       conn.Open()
-      Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        conn.Close()
+        Throw
+      End Try
     End Function
 #End Region
 
