@@ -31,9 +31,12 @@ Namespace Model.Providers.Database
             Dim command As New SqlClient.SqlCommand("LicenseModule_Delete", connection)
             command.Parameters.Add("@LicenseModuleId", System.Data.SqlDbType.Int).Value = licenseModuleId
             command.CommandType = Data.CommandType.StoredProcedure
-            connection.Open()
-            command.ExecuteNonQuery()
-            connection.Close()
+            Try
+                connection.Open()
+                command.ExecuteNonQuery()
+            Finally
+                connection.Close()
+            End Try
             ' The license is read after the delete so that the refreshed key no longer includes
             ' the removed module. Only an active license triggers a refresh; an inactive one is
             ' left as it is.
@@ -90,7 +93,12 @@ Namespace Model.Providers.Database
             ' CloseConnection hands the connection to the reader. The caller's Finally closes the
             ' reader, and that also closes this connection; without this flag, every load would
             ' leave a connection open.
-            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connection.Close()
+                Throw
+            End Try
         End Function 'LicenseModuleLoadById_DR
 
         ''' <summary>
@@ -130,7 +138,12 @@ Namespace Model.Providers.Database
             command.Parameters.Add("@LicenseId ", System.Data.SqlDbType.Int).Value = licenseId
             command.CommandType = CommandType.StoredProcedure
             connection.Open()
-            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connection.Close()
+                Throw
+            End Try
         End Function 'LicenseModuleLoadByLicenseId_DR
 
         ''' <summary>
@@ -183,7 +196,12 @@ Namespace Model.Providers.Database
             com.Parameters.Add("@ModuleId ", SqlDbType.Int).Value = moduleId
             com.CommandType = CommandType.StoredProcedure
             conn.Open()
-            Return com.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return com.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
         End Function 'LicenseModuleLoadAllowedModules_DR
 
         ''' <summary>
@@ -223,7 +241,12 @@ Namespace Model.Providers.Database
             com.Parameters.Add("@ModuleId", SqlDbType.Int).Value = moduleId
             com.CommandType = CommandType.StoredProcedure
             conn.Open()
-            Return com.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return com.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
         End Function 'LicenseModuleLoadByLicenseIdModuleId_DR
 
         Public Overrides Sub Save(licenseModule As GartaNia.Fundamentals.Model.LicenseManager.LicenseModule)
