@@ -68,8 +68,11 @@ Namespace Model.Providers.Database
       dbCommand.Parameters.Add("@RecordId", SqlDbType.Int).Value = recordId
       dbCommand.CommandType = CommandType.StoredProcedure
       dbConnection.Open()
-      dbCommand.ExecuteNonQuery()
-      dbConnection.Close()
+      Try
+        dbCommand.ExecuteNonQuery()
+      Finally
+        dbConnection.Close()
+      End Try
     End Sub
 
 #End Region
@@ -102,8 +105,11 @@ Namespace Model.Providers.Database
       End With
       dbCommand.CommandType = CommandType.StoredProcedure
       dbConnection.Open()
-      dbCommand.ExecuteNonQuery()
-      dbConnection.Close()
+      Try
+        dbCommand.ExecuteNonQuery()
+      Finally
+        dbConnection.Close()
+      End Try
 
       ' The id comes from the procedure's RETURN value, not from a result set, and a procedure
       ' that ends without RETURN gives 0. The id is written back into linkedPicture as well as
@@ -134,8 +140,11 @@ Namespace Model.Providers.Database
       End With
       dbCommand.CommandType = CommandType.StoredProcedure
       dbConnection.Open()
-      dbCommand.ExecuteNonQuery()
-      dbConnection.Close()
+      Try
+        dbCommand.ExecuteNonQuery()
+      Finally
+        dbConnection.Close()
+      End Try
 
       linkedPicture.LinkedPictureId = CInt(dbCommand.Parameters("@ReturnId").Value)
 
@@ -248,12 +257,10 @@ Namespace Model.Providers.Database
         Do While dr.Read()
           updatedIdList.Add(dr.LinkedPictureId)
         Loop
-      Catch ex As Exception
-        If dr IsNot Nothing Then
-          dr.Close()
-        End If
+      Finally
+        dataReader.Close()
+        dbConnection.Close()
       End Try
-      dbConnection.Close()
 
       ' Output parameters of a command run with ExecuteReader are filled only once its results are
       ' finished and closed, so @CurrentDate is read after the connection is closed. The value
@@ -282,9 +289,10 @@ Namespace Model.Providers.Database
           ' The user ids are read from the RecordId column of the result.
           returnList.Add(linkedPictureRead.RecordId)
         Loop
-      Catch ex As Exception
+      Finally
+        dataReader.Close()
+        dbConnection.Close()
       End Try
-      dbConnection.Close()
 
       dbConnection.Dispose()
 
