@@ -90,7 +90,12 @@ Namespace Model.Providers.Database.Localization
 			Command.CommandType = CommandType.StoredProcedure
 			Command.Parameters.Add("@Language", SqlDbType.Int).Value = CType(language, Integer)
 			Connection.Open()
-			Return Command.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return Command.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				Connection.Close()
+				Throw
+			End Try
 		End Function
 
 #Region "Stored Procedure Wrapper Classes"
