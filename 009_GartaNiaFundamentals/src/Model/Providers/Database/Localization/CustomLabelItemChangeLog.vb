@@ -24,7 +24,7 @@ Namespace Model.Providers.Database.Localization
         Public Overrides Function LoadByLabelItem(ByVal labelItem As GartaNia.Fundamentals.Model.Localization.LabelItem) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Localization.CustomLabelItemChangeLog)
             Dim cCustomLabelItemChangeLogs As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Localization.CustomLabelItemChangeLog)
             Dim dr As CustomLabelItemChangeLogLoadByLabelItem = Nothing
-            Dim cLabelItem As OriginalLabelItem = Nothing
+            Dim cLabelItem As OriginalLabelItem = TryCast(labelItem, OriginalLabelItem)
 
             Try
                 dr = New CustomLabelItemChangeLogLoadByLabelItem(LoadByLabelItem_DR(labelItem))
