@@ -205,8 +205,8 @@ Namespace Model.Providers.Database
         End Function
 
         ''' <summary>
-        ''' Builds and executes the search. The connection is opened here but not closed; it travels
-        ''' with the returned reader and closes when the reader does.
+        ''' Builds and executes the search. The connection opened here travels with the returned
+        ''' reader and closes when the reader does; only a failing search closes it here.
         ''' </summary>
         Private Function LogEntryLoadLog_DR(ByVal searchQuery As Fundamentals.Model.Log.SearchQuery) As SqlDataReader
             ' Unlike the other loads, the search uses the provider's longer-timeout connection
@@ -236,7 +236,12 @@ Namespace Model.Providers.Database
             command.Parameters.Add("@pageIndex", SqlDbType.Int).Value = searchQuery.PageIndex
             command.CommandType = CommandType.StoredProcedure
             connection.Open()
-            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connection.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -312,7 +317,12 @@ Namespace Model.Providers.Database
             command.Parameters.Add("@loadOwnRecords", SqlDbType.Bit).Value = loadOwnRecords
             command.CommandType = CommandType.StoredProcedure
             connection.Open()
-            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connection.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -370,7 +380,12 @@ Namespace Model.Providers.Database
             command.Parameters.Add("@subscriptionUserId", SqlDbType.Int).Value = subscriptionUserId
             command.CommandType = CommandType.StoredProcedure
             connection.Open()
-            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connection.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -456,7 +471,12 @@ Namespace Model.Providers.Database
             command.Parameters.Add("@ActionId", SqlDbType.Int).Value = CInt(actionId)
             command.CommandType = CommandType.StoredProcedure
             connection.Open()
-            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connection.Close()
+                Throw
+            End Try
         End Function
 
         Private Function LoadEntryByRecordAndIdUserId_DR(ByVal recordId As Integer,
@@ -470,7 +490,12 @@ Namespace Model.Providers.Database
             command.Parameters.Add("@UserId", SqlDbType.Int).Value = Provider.UserId
             command.CommandType = CommandType.StoredProcedure
             connection.Open()
-            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connection.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -538,7 +563,12 @@ Namespace Model.Providers.Database
             command.Parameters.Add("@currentLogEntryId", SqlDbType.Int).Value = currentLogEntryId
             command.CommandType = CommandType.StoredProcedure
             connection.Open()
-            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connection.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
