@@ -49,8 +49,11 @@ Namespace Model.Providers.Database
             End With
             oCmd.CommandType = CommandType.StoredProcedure
             oDB.Open()
-            oCmd.ExecuteNonQuery()
-            oDB.Close()
+            Try
+                oCmd.ExecuteNonQuery()
+            Finally
+                oDB.Close()
+            End Try
 
             ' A ReturnValue parameter is filled only once execution completes, so it is read after
             ' ExecuteNonQuery. Closing the connection beforehand does not clear it.
@@ -63,8 +66,10 @@ Namespace Model.Providers.Database
         Public Overrides Function GetUnsended() As GartaNiaObjectList(Of Model.Log.LogException)
             Dim logExceptions As New GartaNiaObjectList(Of Model.Log.LogException)
             Dim unsendedReader As LogExceptionGetUnsended
+            Dim dataReader As Microsoft.Data.SqlClient.SqlDataReader = Nothing
             Try
-                unsendedReader = New LogExceptionGetUnsended(GetUnsended_DR())
+                dataReader = GetUnsended_DR()
+                unsendedReader = New LogExceptionGetUnsended(dataReader)
                 While unsendedReader.Read
                     Dim objectData = New Model.Log.LogException(DatabaseProvider)
 
@@ -77,6 +82,7 @@ Namespace Model.Providers.Database
                 ' The reader behind this wrapper was opened with CloseConnection, so closing it
                 ' also releases the connection, whether the loop ends normally or a row throws.
                 If unsendedReader IsNot Nothing Then unsendedReader.Close()
+                If dataReader IsNot Nothing Then dataReader.Close()
             End Try
             Return logExceptions
         End Function
@@ -88,7 +94,12 @@ Namespace Model.Providers.Database
             oDB.Open()
             ' The open connection is handed to the returned reader, and CloseConnection closes it
             ' when the reader is closed.
-            Return oCmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return oCmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                oDB.Close()
+                Throw
+            End Try
         End Function
 
         Private Sub FillProperties(ByVal objectData As Model.Log.LogException, ByVal dr As LogExceptionGetUnsended)
