@@ -61,8 +61,11 @@ Namespace Model.Providers.Database
             ' parameters would not be passed to the procedure.
             cm.CommandType = CommandType.StoredProcedure
             cn.Open()
-            cm.ExecuteNonQuery()
-            cn.Close()
+            Try
+                cm.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
         End Sub
 
         ''' <summary>
@@ -93,8 +96,11 @@ Namespace Model.Providers.Database
             End With
             cm.CommandType = CommandType.StoredProcedure
             cn.Open()
-            cm.ExecuteNonQuery()
-            cn.Close()
+            Try
+                cm.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
         End Sub
 
         ''' <summary>
@@ -132,12 +138,15 @@ Namespace Model.Providers.Database
             End With
             cm.CommandType = CommandType.StoredProcedure
             cn.Open()
-            cm.ExecuteNonQuery()
+            Try
+                cm.ExecuteNonQuery()
 			' The return value is only filled in once ExecuteNonQuery has finished, so it can only
 			' be read after execution. A procedure that ends without an explicit RETURN gives 0.
 			Dim exceptionId as Integer = CType(cm.Parameters("@ReturnId").Value, Integer)
-            cn.Close()
-            return exceptionID
+                return exceptionID
+            Finally
+                cn.Close()
+            End Try
         End Function
 
         ''' <summary>
