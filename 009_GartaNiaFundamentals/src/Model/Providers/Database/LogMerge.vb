@@ -36,11 +36,16 @@ Namespace Model.Providers.Database
                 .Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
             End With
             oCmd.CommandType = CommandType.StoredProcedure
-            oDB.Open()
-            oCmd.ExecuteNonQuery()
-            oDB.Close()
+            Try
+                oDB.Open()
+                oCmd.ExecuteNonQuery()
+                oDB.Close()
 
-            Return CInt(oCmd.Parameters("@ReturnId").Value)
+                Return CInt(oCmd.Parameters("@ReturnId").Value)
+            Finally
+                oCmd.Dispose()
+                oDB.Dispose()
+            End Try
         End Function
 #End Region
 
