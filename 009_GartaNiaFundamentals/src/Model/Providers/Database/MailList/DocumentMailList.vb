@@ -245,7 +245,13 @@ Namespace Model.Providers.Database.MailList
             conn.Open()
             ' With CloseConnection, closing the reader also closes conn. No other reference to
             ' conn is kept.
-            Dim dr As SqlDataReader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim dr As SqlDataReader
+            Try
+                dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
             Return dr
         End Function
 
@@ -507,7 +513,7 @@ Namespace Model.Providers.Database.MailList
                 _RefNodeId = GartaNiaDB.SQLDataReader.GetOrdinal("RefNodeId")
                 _NodeType = GartaNiaDB.SQLDataReader.GetOrdinal("NodeType")
                 _CheckOutPath = GartaNiaDB.SQLDataReader.GetOrdinal("CheckOutPath")
-                _CheckOutTo = GartaNiaDB.SQLDataReader.GetOrdinal("MinorVersion")
+                _CheckOutTo = GartaNiaDB.SQLDataReader.GetOrdinal("CheckOutTo")
                 _DocumentStoreId = GartaNiaDB.SQLDataReader.GetOrdinal("DocumentStoreId")
                 _Deleted = GartaNiaDB.SQLDataReader.GetOrdinal("Deleted")
                 _Name = GartaNiaDB.SQLDataReader.GetOrdinal("Name")
@@ -871,7 +877,13 @@ Namespace Model.Providers.Database.MailList
             cmd.CommandType = CommandType.StoredProcedure
 
             conn.Open()
-            Dim dr As SqlDataReader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Dim dr As SqlDataReader
+            Try
+                dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
             Return dr
         End Function
 
@@ -922,9 +934,12 @@ Namespace Model.Providers.Database.MailList
 
             cmd.CommandType = CommandType.StoredProcedure
 
-            conn.Open()
-            cmd.ExecuteNonQuery()
-            conn.Close()
+            Try
+                conn.Open()
+                cmd.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
 
             ' Parts are synced only after the list row is written, and they take their DocumentId
             ' from the list.
@@ -963,6 +978,12 @@ Namespace Model.Providers.Database.MailList
                         ' Deletion goes by the full four-field key, matching how parts are told
                         ' apart everywhere else in this class.
                         DatabaseProvider.DocumentMailListPart.Delete(part.DocumentId, part.PartMailListType, part.PartTableId, part.PartRecordId)
+                    Next
+                End If
+
+                If keysToBeInserted.Count > 0 Then
+                    For Each part As GartaNia.Fundamentals.Model.MailList.DocumentMailListPart In keysToBeInserted
+                        DatabaseProvider.DocumentMailListPart.Save(part)
                     Next
                 End If
 
