@@ -64,10 +64,13 @@ Namespace Model.Providers.Database.MailList
             End With
             sqlDBCommand.CommandType = CommandType.StoredProcedure
 
-            sqlDBConnection.Open()
-            sqlDBCommand.ExecuteNonQuery()
-            sqlDBConnection.Close()
-            sqlDBConnection.Dispose()
+            Try
+                sqlDBConnection.Open()
+                sqlDBCommand.ExecuteNonQuery()
+            Finally
+                sqlDBConnection.Close()
+                sqlDBConnection.Dispose()
+            End Try
         End Sub
 #End Region
 
