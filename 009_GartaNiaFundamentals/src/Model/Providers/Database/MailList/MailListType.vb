@@ -48,7 +48,12 @@ Namespace Model.Providers.Database.MailList
             sqlDBCommand.Parameters.Add("@MailListTypeId", SqlDbType.Int).Value = mailListTypeId
             sqlDBConnection.Open()
 
-            Return sqlDBCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return sqlDBCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                sqlDBConnection.Close()
+                Throw
+            End Try
         End Function
 
         Private Class MailListTypeLoadById
@@ -129,7 +134,12 @@ Namespace Model.Providers.Database.MailList
             sqlDBCommand.CommandType = CommandType.StoredProcedure
             sqlDBConnection.Open()
 
-            Return sqlDBCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return sqlDBCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                sqlDBConnection.Close()
+                Throw
+            End Try
         End Function
 
 
@@ -196,8 +206,6 @@ Namespace Model.Providers.Database.MailList
                 sqlDBCommand.ExecuteNonQuery()
                 mailListTypeId = CInt(sqlDBCommand.Parameters("@ReturnId").Value)
                 mailListType.MailListTypeId = mailListTypeId
-            Catch ex As Exception
-                ex.ToString()
             Finally
                 sqlDBConnection.Close()
             End Try
@@ -297,9 +305,12 @@ Namespace Model.Providers.Database.MailList
             sqlDBCommand.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
             sqlDBCommand.CommandType = CommandType.StoredProcedure
 
-            sqlDBConnection.Open()
-            sqlDBCommand.ExecuteNonQuery()
-            sqlDBConnection.Close()
+            Try
+                sqlDBConnection.Open()
+                sqlDBCommand.ExecuteNonQuery()
+            Finally
+                sqlDBConnection.Close()
+            End Try
 
             ' Read after Close: the return value stays on the parameter once the command has run.
             exists = CBool(sqlDBCommand.Parameters("@ReturnId").Value)
