@@ -78,8 +78,10 @@ Namespace Model.Providers.Database
 		Public Overrides Function LoadUnassigned() As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MailRoomBatchDocument)
 			Dim retVal As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MailRoomBatchDocument)
 			Dim dr As MailRoomBatchDocumentLoadUnassigned
+			Dim reader As SqlClient.SqlDataReader = Nothing
 			Try
-				dr = New MailRoomBatchDocumentLoadUnassigned(Me.MailRoomBatchDocument_LoadUnassigned_DR)
+				reader = Me.MailRoomBatchDocument_LoadUnassigned_DR
+				dr = New MailRoomBatchDocumentLoadUnassigned(reader)
 				While dr.Read
 					' Each loaded document is given this provider's database Provider.
 					Dim TempMailRoomBatchDocument As New GartaNia.Fundamentals.Model.MailRoomBatchDocument(Me.DatabaseProvider)
@@ -88,9 +90,11 @@ Namespace Model.Providers.Database
 				End While
 			Finally
 				' dr is still Nothing if opening the reader or building the wrapper throws, so
-				' Close is only called on a wrapper that was created.
+				' the reader itself is closed when no wrapper was created.
 				If Not dr Is Nothing Then
 					dr.Close()
+				ElseIf Not reader Is Nothing Then
+					reader.Close()
 				End If
 			End Try
 			Return retVal
@@ -143,7 +147,12 @@ Namespace Model.Providers.Database
 			Dim sprocCommand As New SqlClient.SqlCommand("MailRoomBatchDocument_LoadUnapproved", dbConn)
 			sprocCommand.CommandType = Data.CommandType.StoredProcedure
 			dbConn.Open()
-			Return sprocCommand.ExecuteReader(Data.CommandBehavior.CloseConnection)
+			Try
+				Return sprocCommand.ExecuteReader(Data.CommandBehavior.CloseConnection)
+			Catch
+				dbConn.Close()
+				Throw
+			End Try
 		End Function
 
 		''' <summary>
@@ -218,8 +227,10 @@ Namespace Model.Providers.Database
 		Public Overrides Function LoadDistributed() As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MailRoomBatchDocument)
 			Dim retVal As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MailRoomBatchDocument)
 			Dim dr As MailRoomBatchDocumentLoadDistributed
+			Dim reader As SqlClient.SqlDataReader = Nothing
 			Try
-				dr = New MailRoomBatchDocumentLoadDistributed(Me.MailRoomBatchDocument_LoadDistributed_DR)
+				reader = Me.MailRoomBatchDocument_LoadDistributed_DR
+				dr = New MailRoomBatchDocumentLoadDistributed(reader)
 				While dr.Read
 					Dim TempMailRoomBatchDocument As New GartaNia.Fundamentals.Model.MailRoomBatchDocument(Me.DatabaseProvider)
 					FillProperties(CType(TempMailRoomBatchDocument, GartaNia.Fundamentals.Model.MailRoomBatchDocument), dr)
@@ -228,6 +239,8 @@ Namespace Model.Providers.Database
 			Finally
 				If Not dr Is Nothing Then
 					dr.Close()
+				ElseIf Not reader Is Nothing Then
+					reader.Close()
 				End If
 			End Try
 			Return retVal
@@ -275,7 +288,12 @@ Namespace Model.Providers.Database
 			Dim sprocCommand As New SqlClient.SqlCommand("MailRoomBatchDocument_LoadDistributed", dbConn)
 			sprocCommand.CommandType = Data.CommandType.StoredProcedure
 			dbConn.Open()
-			Return sprocCommand.ExecuteReader(Data.CommandBehavior.CloseConnection)
+			Try
+				Return sprocCommand.ExecuteReader(Data.CommandBehavior.CloseConnection)
+			Catch
+				dbConn.Close()
+				Throw
+			End Try
 		End Function
 
 		''' <summary>
