@@ -304,7 +304,12 @@ Namespace Model.Providers.Database
             myCommand = New SqlCommand("MapOverlay_LoadAll", con)
             myCommand.CommandType = CommandType.StoredProcedure
             con.Open()
-            Return myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                con.Dispose()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -321,13 +326,16 @@ Namespace Model.Providers.Database
             mycommand.Parameters.Add("@MapName", SqlDbType.NVarChar, 255).Value = mapName
             mycommand.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
             mycommand.CommandType = CommandType.StoredProcedure
-            myConnection.Open()
-            mycommand.ExecuteNonQuery()
-            myConnection.Close()
-            ' ReturnValue parameters are filled once ExecuteNonQuery completes, so reading after
-            ' Close still works.
-            result = CType(mycommand.Parameters.Item("@ReturnId").Value, Integer)
-            myConnection.Dispose()
+            Try
+                myConnection.Open()
+                mycommand.ExecuteNonQuery()
+                myConnection.Close()
+                ' ReturnValue parameters are filled once ExecuteNonQuery completes, so reading after
+                ' Close still works.
+                result = CType(mycommand.Parameters.Item("@ReturnId").Value, Integer)
+            Finally
+                myConnection.Dispose()
+            End Try
             Return result
         End Function
 
@@ -418,7 +426,12 @@ Namespace Model.Providers.Database
             myCommand.Parameters.Add("@MapOverlayId", SqlDbType.Int).Value = mapOverlayId
             myCommand.CommandType = CommandType.StoredProcedure
             myCon.Open()
-            Return myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return myCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                myCon.Dispose()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
