@@ -171,11 +171,14 @@ Namespace Model.Providers.Database.Menu
             mycommand.Parameters.Add("@name", SqlDbType.NVarChar, 255).Value = name
             mycommand.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
             mycommand.CommandType = CommandType.StoredProcedure
-            myConnection.Open()
-            mycommand.ExecuteNonQuery()
-            myConnection.Close()
-            result = CType(mycommand.Parameters.Item("@ReturnId").Value, Boolean)
-            myConnection.Dispose()
+            Try
+                myConnection.Open()
+                mycommand.ExecuteNonQuery()
+                myConnection.Close()
+                result = CType(mycommand.Parameters.Item("@ReturnId").Value, Boolean)
+            Finally
+                myConnection.Dispose()
+            End Try
             Return result
         End Function
 
@@ -361,11 +364,14 @@ Namespace Model.Providers.Database.Menu
 
             myCommand.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
             myCommand.CommandType = CommandType.StoredProcedure
-            myConnection.Open()
-            myCommand.ExecuteNonQuery()
-            myConnection.Close()
-            result = CType(myCommand.Parameters.Item("@ReturnId").Value, Boolean)
-            myConnection.Dispose()
+            Try
+                myConnection.Open()
+                myCommand.ExecuteNonQuery()
+                myConnection.Close()
+                result = CType(myCommand.Parameters.Item("@ReturnId").Value, Boolean)
+            Finally
+                myConnection.Dispose()
+            End Try
             Return result
         End Function
 
