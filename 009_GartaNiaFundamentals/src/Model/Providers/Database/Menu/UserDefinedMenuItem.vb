@@ -90,8 +90,9 @@ Namespace Model.Providers.Database.Menu
         End Function
 
         ''' <summary>
-        ''' Does not close the connection itself. The reader returned here owns it through
-        ''' CommandBehavior.CloseConnection, so the caller must close the reader.
+        ''' Closes the connection itself only when ExecuteReader fails. Otherwise the reader
+        ''' returned here owns it through CommandBehavior.CloseConnection, so the caller must
+        ''' close the reader.
         ''' </summary>
         Private Function UserDefinedMenuItemLoadById_DR(ByVal userDefinedMenuItemId As Integer) As SqlDataReader
 
@@ -100,7 +101,12 @@ Namespace Model.Providers.Database.Menu
             cmd.Parameters.Add("@MenuItemId", SqlDbType.Int).Value = userDefinedMenuItemId
 
             cn.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
 
         End Function
 
@@ -144,7 +150,12 @@ Namespace Model.Providers.Database.Menu
             cmd.Parameters.Add("@ParentMenuId", SqlDbType.Int).Value = parentMenuId
 
             cn.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
 
         End Function
 
@@ -268,7 +279,12 @@ Namespace Model.Providers.Database.Menu
             Dim cmd As New SqlCommand("UserDefinedMenuItem_LoadAllWithHotKey", cn)
             cmd.CommandType = CommandType.StoredProcedure
             cn.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
 
         End Function
 
