@@ -126,7 +126,7 @@ Namespace Model.Providers.Database
         End Function
 
         ''' <summary>
-        ''' Returns the procedure's return value as a Boolean. There is no Try block here, so errors
+        ''' Returns the procedure's return value as a Boolean. There is no Catch block here, so errors
         ''' reach the caller unwrapped, unlike the other methods of this class. The return value is
         ''' still readable after Close, because it is filled in once ExecuteNonQuery completes.
         ''' </summary>
@@ -140,11 +140,14 @@ Namespace Model.Providers.Database
                 .Add("@ReturnResult", SqlDbType.Bit).Direction = ParameterDirection.ReturnValue
             End With
             cmd.CommandType = CommandType.StoredProcedure
-            cn.Open()
-            cmd.ExecuteNonQuery()
-            cn.Close()
-            result = CBool(cmd.Parameters("@ReturnResult").Value)
-            cn.Dispose()
+            Try
+                cn.Open()
+                cmd.ExecuteNonQuery()
+                cn.Close()
+                result = CBool(cmd.Parameters("@ReturnResult").Value)
+            Finally
+                cn.Dispose()
+            End Try
             Return result
         End Function
 
@@ -271,7 +274,12 @@ Namespace Model.Providers.Database
             Dim cmd As New SqlCommand("MetaFormSkin_LoadAll", cn)
             cmd.CommandType = CommandType.StoredProcedure
             cn.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -284,7 +292,12 @@ Namespace Model.Providers.Database
             cmd.Parameters.Add("@metaFormSkinId", SqlDbType.Int).Value = metaFormSkinId
             cmd.CommandType = CommandType.StoredProcedure
             cn.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
