@@ -28,6 +28,32 @@ Namespace Model.Providers.Database.MetaForms
     End Property
 
     ''' <summary>
+    ''' Runs the command as a reader that closes its connection. If the reader cannot be created,
+    ''' the connection is closed before the error is passed on.
+    ''' </summary>
+    Private Shared Function ExecuteClosingReader(cn As SqlConnection, cmd As SqlCommand) As SqlDataReader
+      Try
+        Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        cn.Close()
+        Throw
+      End Try
+    End Function
+
+    ''' <summary>
+    ''' Builds a reader wrapper. If the wrapper cannot be built, the reader, and with it the
+    ''' connection, is closed before the error is passed on.
+    ''' </summary>
+    Private Shared Function WrapReader(Of T)(reader As SqlDataReader, create As System.Func(Of SqlDataReader, T)) As T
+      Try
+        Return create(reader)
+      Catch
+        reader.Close()
+        Throw
+      End Try
+    End Function
+
+    ''' <summary>
     ''' Returns every row of FormField_LoadOutlookFields, in procedure order. An empty result gives
     ''' an empty list.
     ''' </summary>
@@ -35,7 +61,7 @@ Namespace Model.Providers.Database.MetaForms
       Dim objectList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field)()
       Dim dr As GetOutlookFields = Nothing
       Try
-        dr = New GetOutlookFields(GetOutlookFields_DR)
+        dr = WrapReader(Of GetOutlookFields)(GetOutlookFields_DR(), Function(r) New GetOutlookFields(r))
         While dr.Read
           Dim ObjectData As GartaNia.Fundamentals.Model.MetaForms.Field = New GartaNia.Fundamentals.Model.MetaForms.Field(DatabaseProvider)
           Me.FillProperties(ObjectData, dr)
@@ -59,7 +85,7 @@ Namespace Model.Providers.Database.MetaForms
       Try
         ' The name list goes to the procedure as one string, unchanged. How it is split is up to
         ' FormField_LoadItemsCountByNameList.
-        dr = New GetItemsCountByFieldNameList(GetItemsCountByFieldNameList_DR(nameList))
+        dr = WrapReader(Of GetItemsCountByFieldNameList)(GetItemsCountByFieldNameList_DR(nameList), Function(r) New GetItemsCountByFieldNameList(r))
         While dr.Read
           ' One entry is added per result row, keyed by the Name column. For example, a row with
           ' Name "Invoice" and Count 3 becomes the entry "Invoice" → 3.
@@ -85,14 +111,17 @@ Namespace Model.Providers.Database.MetaForms
       ' CheckName reads.
       cmd.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
       cmd.CommandType = CommandType.StoredProcedure
-      cn.Open()
-      cmd.ExecuteNonQuery()
-      cn.Close()
+      Try
+        cn.Open()
+        cmd.ExecuteNonQuery()
+      Finally
+        cn.Close()
+        cn.Dispose()
+      End Try
       ' The return value is available once ExecuteNonQuery has finished, so reading it after the
       ' connection is closed still works. CBool maps 0 to False and any other value, for example 1
       ' or -1, to True.
       CheckName = CBool(cmd.Parameters("@ReturnId").Value)
-      cn.Dispose()
     End Function
 
     ''' <summary>
@@ -162,9 +191,12 @@ Namespace Model.Providers.Database.MetaForms
       cmd.Parameters.Add("@UseInSearch", SqlDbType.Bit).Value = [field].UseInSearch
       cmd.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
       cmd.CommandType = CommandType.StoredProcedure
-      cn.Open()
-      cmd.ExecuteNonQuery()
-      cn.Close()
+      Try
+        cn.Open()
+        cmd.ExecuteNonQuery()
+      Finally
+        cn.Close()
+      End Try
       ' The procedure's return value becomes the field's id. It is written back into the object
       ' that was passed in, so after saving a new field the caller's instance holds the id the
       ' database assigned. Save returns that same number.
@@ -180,7 +212,7 @@ Namespace Model.Providers.Database.MetaForms
       Dim ObjectData As GartaNia.Fundamentals.Model.MetaForms.Field = Nothing
       Dim dr As GetMirror = Nothing
       Try
-        dr = New GetMirror(GetMirror_DR())
+        dr = WrapReader(Of GetMirror)(GetMirror_DR(), Function(r) New GetMirror(r))
         If dr.Read Then
           ObjectData = New GartaNia.Fundamentals.Model.MetaForms.Field(DatabaseProvider)
           Me.FillProperties(ObjectData, dr)
@@ -199,7 +231,7 @@ Namespace Model.Providers.Database.MetaForms
       Dim ObjectData As GartaNia.Fundamentals.Model.MetaForms.Field = Nothing
       Dim dr As GetResponsibleField = Nothing
       Try
-        dr = New GetResponsibleField(GetResponsibleField_DR())
+        dr = WrapReader(Of GetResponsibleField)(GetResponsibleField_DR(), Function(r) New GetResponsibleField(r))
         If dr.Read Then
           ObjectData = New GartaNia.Fundamentals.Model.MetaForms.Field(DatabaseProvider)
           Me.FillProperties(ObjectData, dr)
@@ -249,7 +281,7 @@ Namespace Model.Providers.Database.MetaForms
       cmd.CommandType = CommandType.StoredProcedure
 
       cn.Open()
-      Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Return ExecuteClosingReader(cn, cmd)
     End Function
 
     ''' <summary>
@@ -259,7 +291,7 @@ Namespace Model.Providers.Database.MetaForms
       Dim ObjectData As GartaNia.Fundamentals.Model.MetaForms.Field = Nothing
       Dim dr As GetById = Nothing
       Try
-        dr = New GetById(GetById_DR(fieldId))
+        dr = WrapReader(Of GetById)(GetById_DR(fieldId), Function(r) New GetById(r))
         If dr.Read Then
           ObjectData = New GartaNia.Fundamentals.Model.MetaForms.Field(DatabaseProvider)
           Me.FillProperties(ObjectData, dr)
@@ -311,7 +343,7 @@ Namespace Model.Providers.Database.MetaForms
       cmd.CommandType = CommandType.StoredProcedure
       cmd.Parameters.Add("@id", SqlDbType.Int).Value = fieldId
       cn.Open()
-      Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Return ExecuteClosingReader(cn, cmd)
     End Function
 
     ''' <summary>
@@ -321,7 +353,7 @@ Namespace Model.Providers.Database.MetaForms
       Dim objectList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field)()
       Dim dr As LoadByTypeField = Nothing
       Try
-        dr = New LoadByTypeField(LoadByType_DR(type, includeOutlook))
+        dr = WrapReader(Of LoadByTypeField)(LoadByType_DR(type, includeOutlook), Function(r) New LoadByTypeField(r))
         While dr.Read
           Dim ObjectData As GartaNia.Fundamentals.Model.MetaForms.Field = New GartaNia.Fundamentals.Model.MetaForms.Field(DatabaseProvider)
           Me.FillProperties(ObjectData, dr)
@@ -374,7 +406,7 @@ Namespace Model.Providers.Database.MetaForms
       cmd.Parameters.Add("@IncludeOutlook", SqlDbType.Bit).Value = includeOutlook
       cmd.CommandType = CommandType.StoredProcedure
       cn.Open()
-      Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Return ExecuteClosingReader(cn, cmd)
     End Function
 
     ''' <summary>
@@ -384,7 +416,7 @@ Namespace Model.Providers.Database.MetaForms
       Dim objectList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field)()
       Dim dr As Load_ByFormId = Nothing
       Try
-        dr = New Load_ByFormId(Load_ByFormId_DR(formId))
+        dr = WrapReader(Of Load_ByFormId)(Load_ByFormId_DR(formId), Function(r) New Load_ByFormId(r))
         While dr.Read
           Dim ObjectData As GartaNia.Fundamentals.Model.MetaForms.Field = New GartaNia.Fundamentals.Model.MetaForms.Field(DatabaseProvider)
           Me.FillProperties(ObjectData, dr)
@@ -436,7 +468,7 @@ Namespace Model.Providers.Database.MetaForms
       cmd.Parameters.Add("@formId", SqlDbType.Int).Value = formId
       cmd.CommandType = CommandType.StoredProcedure
       cn.Open()
-      Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Return ExecuteClosingReader(cn, cmd)
     End Function
 
     ''' <summary>
@@ -446,7 +478,7 @@ Namespace Model.Providers.Database.MetaForms
       Dim objectList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field)()
       Dim dr As GetAll = Nothing
       Try
-        dr = New GetAll(GetAll_DR())
+        dr = WrapReader(Of GetAll)(GetAll_DR(), Function(r) New GetAll(r))
         While dr.Read
           Dim ObjectData As GartaNia.Fundamentals.Model.MetaForms.Field = New GartaNia.Fundamentals.Model.MetaForms.Field(DatabaseProvider)
           Me.FillProperties(ObjectData, dr)
@@ -489,7 +521,7 @@ Namespace Model.Providers.Database.MetaForms
 
       cmd.CommandType = CommandType.StoredProcedure
       cn.Open()
-      Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Return ExecuteClosingReader(cn, cmd)
     End Function
 
     ''' <summary>
@@ -500,7 +532,7 @@ Namespace Model.Providers.Database.MetaForms
       Dim objectList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field)()
       Dim dr As GetAllNumeric = Nothing
       Try
-        dr = New GetAllNumeric(GetAllNumeric_DR())
+        dr = WrapReader(Of GetAllNumeric)(GetAllNumeric_DR(), Function(r) New GetAllNumeric(r))
         While dr.Read
           Dim objectData As GartaNia.Fundamentals.Model.MetaForms.Field = New GartaNia.Fundamentals.Model.MetaForms.Field(DatabaseProvider)
           Me.FillProperties(objectData, dr)
@@ -538,7 +570,7 @@ Namespace Model.Providers.Database.MetaForms
 
       cmd.CommandType = CommandType.StoredProcedure
       cn.Open()
-      Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Return ExecuteClosingReader(cn, cmd)
     End Function
 
     ''' <summary>
@@ -549,7 +581,7 @@ Namespace Model.Providers.Database.MetaForms
       Dim objectList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field)()
       Dim dr As LoadForArchivingDR = Nothing
       Try
-        dr = New LoadForArchivingDR(LoadForArchiving_DR(usage))
+        dr = WrapReader(Of LoadForArchivingDR)(LoadForArchiving_DR(usage), Function(r) New LoadForArchivingDR(r))
         While dr.Read
           Dim ObjectData As GartaNia.Fundamentals.Model.MetaForms.Field = New GartaNia.Fundamentals.Model.MetaForms.Field(DatabaseProvider)
           Me.FillProperties(ObjectData, dr)
@@ -596,7 +628,7 @@ Namespace Model.Providers.Database.MetaForms
       cmd.Parameters.Add("@Usage", SqlDbType.Int).Value = usage
       cmd.CommandType = CommandType.StoredProcedure
       cn.Open()
-      Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Return ExecuteClosingReader(cn, cmd)
     End Function
 
     ''' <summary>
@@ -607,7 +639,7 @@ Namespace Model.Providers.Database.MetaForms
       Dim ObjectList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field)()
       Dim dr As LoadAllForSearchDR = Nothing
       Try
-        dr = New LoadAllForSearchDR(LoadAllForSearch_DR(type))
+        dr = WrapReader(Of LoadAllForSearchDR)(LoadAllForSearch_DR(type), Function(r) New LoadAllForSearchDR(r))
         While dr.Read
           Dim objectData As GartaNia.Fundamentals.Model.MetaForms.Field = New GartaNia.Fundamentals.Model.MetaForms.Field(DatabaseProvider)
           Me.FillProperties(objectData, dr)
@@ -658,7 +690,7 @@ Namespace Model.Providers.Database.MetaForms
       cmd.Parameters.Add("@Type", SqlDbType.Int).Value = type
       cmd.CommandType = CommandType.StoredProcedure
       cn.Open()
-      Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Return ExecuteClosingReader(cn, cmd)
     End Function
 
     ''' <summary>
@@ -669,7 +701,7 @@ Namespace Model.Providers.Database.MetaForms
       Dim objectList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field)()
       Dim dr As GetByIdList = Nothing
       Try
-        dr = New GetByIdList(GetByIdList_DR(fieldIdList))
+        dr = WrapReader(Of GetByIdList)(GetByIdList_DR(fieldIdList), Function(r) New GetByIdList(r))
         While dr.Read
           Dim ObjectData As GartaNia.Fundamentals.Model.MetaForms.Field = New GartaNia.Fundamentals.Model.MetaForms.Field(DatabaseProvider)
           Me.FillProperties(ObjectData, dr)
@@ -721,7 +753,7 @@ Namespace Model.Providers.Database.MetaForms
       cmd.Parameters.Add("@fieldIdList", SqlDbType.NVarChar, 65535).Value = fieldIdList
       cmd.CommandType = CommandType.StoredProcedure
       cn.Open()
-      Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Return ExecuteClosingReader(cn, cmd)
     End Function
 
     ''' <summary>
@@ -731,7 +763,7 @@ Namespace Model.Providers.Database.MetaForms
       Dim objectList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field)()
       Dim dr As GetByNameList = Nothing
       Try
-        dr = New GetByNameList(GetByNameList_DR(fieldNameList))
+        dr = WrapReader(Of GetByNameList)(GetByNameList_DR(fieldNameList), Function(r) New GetByNameList(r))
         While dr.Read
           Dim ObjectData As GartaNia.Fundamentals.Model.MetaForms.Field = New GartaNia.Fundamentals.Model.MetaForms.Field(DatabaseProvider)
           Me.FillProperties(ObjectData, dr)
@@ -780,7 +812,7 @@ Namespace Model.Providers.Database.MetaForms
       cmd.Parameters.Add("@nameList", SqlDbType.NVarChar, 65535).Value = fieldNameList
       cmd.CommandType = CommandType.StoredProcedure
       cn.Open()
-      Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Return ExecuteClosingReader(cn, cmd)
     End Function
 
     ''' <summary>
@@ -865,8 +897,8 @@ Namespace Model.Providers.Database.MetaForms
     Public Overrides Function IsUsedOnForms(fieldId As Integer) As Integer()
       Dim dataReader As SqlDataReader = Nothing
       Dim formsList As New List(Of Integer)
+      Dim cn As New SqlConnection(DatabaseProvider.ConnectionString)
       Try
-        Dim cn As New SqlConnection(DatabaseProvider.ConnectionString)
         Dim cmd As New SqlCommand("FormField_IsUsedOnForms", cn)
 
         cmd.Parameters.Add("@fieldId", SqlDbType.Int).Value = fieldId
@@ -886,8 +918,10 @@ Namespace Model.Providers.Database.MetaForms
         cn.Close()
       Catch e As Exception
         e.ToString()
+        Throw
       Finally
         If dataReader IsNot Nothing Then dataReader.Close()
+        cn.Close()
       End Try
       Return formsList.ToArray()
     End Function
@@ -978,7 +1012,7 @@ Namespace Model.Providers.Database.MetaForms
 
       cmd.CommandType = CommandType.StoredProcedure
       cn.Open()
-      Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Return ExecuteClosingReader(cn, cmd)
     End Function
 
     Private Function GetItemsCountByFieldNameList_DR(nameList As String) As SqlDataReader
@@ -989,7 +1023,7 @@ Namespace Model.Providers.Database.MetaForms
       cmd.Parameters.Add("@nameList", SqlDbType.NVarChar).Value = nameList
       cmd.CommandType = CommandType.StoredProcedure
       cn.Open()
-      Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Return ExecuteClosingReader(cn, cmd)
     End Function
 
     ''' <summary>
@@ -1002,7 +1036,7 @@ Namespace Model.Providers.Database.MetaForms
 
       cmd.CommandType = CommandType.StoredProcedure
       cn.Open()
-      Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Return ExecuteClosingReader(cn, cmd)
     End Function
 
 #Region "Data Reader classes"
@@ -3375,7 +3409,7 @@ Namespace Model.Providers.Database.MetaForms
       Dim Text As String = String.Empty
       Dim dr As LoadTextFromValueSP = Nothing
       Try
-        dr = New LoadTextFromValueSP(LoadTextFromValue_DR(name, valueId))
+        dr = WrapReader(Of LoadTextFromValueSP)(LoadTextFromValue_DR(name, valueId), Function(r) New LoadTextFromValueSP(r))
         ' Only the first row counts. With no row, the method returns String.Empty rather than
         ' Nothing.
         If dr.Read Then
@@ -3396,7 +3430,7 @@ Namespace Model.Providers.Database.MetaForms
       cmd.Parameters.Add("@Name", SqlDbType.VarChar, 50).Value = name
       cmd.CommandType = CommandType.StoredProcedure
       cn.Open()
-      Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Return ExecuteClosingReader(cn, cmd)
     End Function
 
     ''' <summary>
@@ -3434,7 +3468,7 @@ Namespace Model.Providers.Database.MetaForms
       cmd.CommandType = CommandType.StoredProcedure
       cn.Open()
 
-      Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Return ExecuteClosingReader(cn, cmd)
     End Function
 
     ''' <summary>
@@ -3444,7 +3478,7 @@ Namespace Model.Providers.Database.MetaForms
       Dim ObjectList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field)()
       Dim dr As LoadForDocumentDistribution = Nothing
       Try
-        dr = New LoadForDocumentDistribution(LoadFieldsForDocumentDistribution_DR())
+        dr = WrapReader(Of LoadForDocumentDistribution)(LoadFieldsForDocumentDistribution_DR(), Function(r) New LoadForDocumentDistribution(r))
         While dr.Read
           Dim objectData As GartaNia.Fundamentals.Model.MetaForms.Field = New GartaNia.Fundamentals.Model.MetaForms.Field(DatabaseProvider)
           Me.FillProperties(objectData, dr)
@@ -3462,7 +3496,7 @@ Namespace Model.Providers.Database.MetaForms
 
       cmd.CommandType = CommandType.StoredProcedure
       cn.Open()
-      Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Return ExecuteClosingReader(cn, cmd)
     End Function
 
     ''' <summary>
