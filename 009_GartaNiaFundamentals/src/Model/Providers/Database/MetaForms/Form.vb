@@ -192,12 +192,14 @@ Namespace Model.Providers.Database.MetaForms
 
       ' The connection is opened only after all parameters are in place, which keeps it open for
       ' the shortest time.
-      myConnection.Open()
+      Try
+        myConnection.Open()
 
-      ' Execute the command
-      myCommand.ExecuteNonQuery()
-
-      myConnection.Close()
+        ' Execute the command
+        myCommand.ExecuteNonQuery()
+      Finally
+        myConnection.Close()
+      End Try
 
     End Sub
 
@@ -228,17 +230,19 @@ Namespace Model.Providers.Database.MetaForms
       ' 60-character name is checked in full here but cut to its first 50 characters when saved.
       myCommand.CommandType = CommandType.StoredProcedure
 
-      myConnection.Open()
+      Try
+        myConnection.Open()
 
-      ' Execute the command
-      myCommand.ExecuteNonQuery()
+        ' Execute the command
+        myCommand.ExecuteNonQuery()
+      Finally
+        myConnection.Close()
+        myConnection.Dispose()
+      End Try
 
-      myConnection.Close()
-
-      ' The return value is copied out before Dispose, so the result no longer depends on the
-      ' command after the connection is gone.
+      ' The return value is read from the command's parameter, which keeps its value after the
+      ' connection is gone.
       Dim retval As Boolean = CBool(myCommand.Parameters("@ReturnId").Value)
-      myConnection.Dispose()
 
       Return retval
 
@@ -358,6 +362,7 @@ Namespace Model.Providers.Database.MetaForms
           ObjectData.Name = dr.Name
           ObjectData.Type = dr.Type
           ObjectData.FormKind = dr.FormKind
+          ObjectData.FormUsage = dr.FormUsage
           ObjectData.Description = dr.Description
           ObjectData.Xaml = dr.XAML
           ObjectData.PredefinedTitle = dr.PredefinedTitle
@@ -371,6 +376,7 @@ Namespace Model.Providers.Database.MetaForms
             ObjectData.JournalItem = dr.Taxonomy
             ObjectData.JournalItemName = dr.JournalItemName
           End If
+          ObjectData.IsDefault = dr.IsDefault
 
           If Not String.IsNullOrEmpty(dr.NextFormCriteria) Then
             ObjectData.NextFormCriteria = Model.MetaForms.Form.NextFormCriteriaCollection.FromXmlString(Provider.NextFormCriteria, dr.NextFormCriteria)
@@ -535,10 +541,13 @@ Namespace Model.Providers.Database.MetaForms
 
       ' Only one command is running at a time, so the same connection object is opened and closed
       ' again for each later step.
-      myConnection.Open()
-      ' Execute the command
-      myCommand.ExecuteNonQuery()
-      myConnection.Close()
+      Try
+        myConnection.Open()
+        ' Execute the command
+        myCommand.ExecuteNonQuery()
+      Finally
+        myConnection.Close()
+      End Try
 
       ' The procedure's return value is the form's id. It is written back onto the form before
       ' anything else, so the tab and field-usage steps below, and the caller, use that id.
@@ -559,10 +568,14 @@ Namespace Model.Providers.Database.MetaForms
 
       ' The connection was closed after Form_Save. SqlConnection can be reopened after Close, so
       ' the same object is used again.
-      myConnection.Open()
-      ' Execute the command
-      myCommand.ExecuteNonQuery()
-      myConnection.Close()
+      Try
+        myConnection.Open()
+        ' Execute the command
+        myCommand.ExecuteNonQuery()
+      Finally
+        myConnection.Close()
+        myConnection.Dispose()
+      End Try
 
       ' Old-design forms are parsed as XAML with a TabControl whose tab items each hold a Grid of
       ' controls. The new-design branch below writes no tab rows.
@@ -705,12 +718,14 @@ Namespace Model.Providers.Database.MetaForms
       ' here.
       myCommand.CommandType = CommandType.StoredProcedure
 
-      myConnection.Open()
+      Try
+        myConnection.Open()
 
-      ' Execute the command
-      myCommand.ExecuteNonQuery()
-
-      myConnection.Close()
+        ' Execute the command
+        myCommand.ExecuteNonQuery()
+      Finally
+        myConnection.Close()
+      End Try
 
       ' As with the other return values, a procedure that ends without an explicit RETURN yields 0
       ' here.
@@ -757,12 +772,14 @@ Namespace Model.Providers.Database.MetaForms
       ' available to callers.
       myCommand.CommandType = CommandType.StoredProcedure
 
-      myConnection.Open()
+      Try
+        myConnection.Open()
 
-      ' Execute the command
-      myCommand.ExecuteNonQuery()
-
-      myConnection.Close()
+        ' Execute the command
+        myCommand.ExecuteNonQuery()
+      Finally
+        myConnection.Close()
+      End Try
     End Sub
 
     ''' <summary>
@@ -808,12 +825,14 @@ Namespace Model.Providers.Database.MetaForms
       ' of matched controls.
       myCommand.CommandType = CommandType.StoredProcedure
 
-      myConnection.Open()
+      Try
+        myConnection.Open()
 
-      ' Execute the command
-      myCommand.ExecuteNonQuery()
-
-      myConnection.Close()
+        ' Execute the command
+        myCommand.ExecuteNonQuery()
+      Finally
+        myConnection.Close()
+      End Try
     End Sub
 
     ''' <summary>
