@@ -143,8 +143,11 @@ Public Class FormVersion
         SqlCommand.Parameters.Add("@Id", Data.SqlDbType.Int).Value = formId
         SqlCommand.CommandType = Data.CommandType.StoredProcedure
         SqlCon.Open()
-        SqlCommand.ExecuteNonQuery()
-        SqlCon.Close()
+        Try
+            SqlCommand.ExecuteNonQuery()
+        Finally
+            SqlCon.Close()
+        End Try
     End Sub
 
 
@@ -156,8 +159,11 @@ Public Class FormVersion
         SqlCommand.Parameters.Add("@UserId", Data.SqlDbType.Int).Value = Me.Provider.UserId
         SqlCommand.CommandType = Data.CommandType.StoredProcedure
         SqlCon.Open()
-        SqlCommand.ExecuteNonQuery()
-        SqlCon.Close()
+        Try
+            SqlCommand.ExecuteNonQuery()
+        Finally
+            SqlCon.Close()
+        End Try
         ' This runs only after the rollback procedure has completed. Field usage is therefore
         ' recomputed from the design in place after the rollback.
         Provider.MetaForms_Form.UpdateFormFieldUsage(formId)
@@ -174,8 +180,11 @@ Public Class FormVersion
         SqlCommand.Parameters.Add("@Id", Data.SqlDbType.Int).Value = FormId
         SqlCommand.CommandType = Data.CommandType.StoredProcedure
         SqlCon.Open()
-        SqlCommand.ExecuteNonQuery()
-        SqlCon.Close()
+        Try
+            SqlCommand.ExecuteNonQuery()
+        Finally
+            SqlCon.Close()
+        End Try
     End Sub
 
 
