@@ -93,7 +93,12 @@ Namespace Model.Providers.Database.MicrosoftOfficeProperty
             mySqlCommand.CommandType = CommandType.StoredProcedure
             mySqlConnection.Open()
 
-            Return mySqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return mySqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                mySqlConnection.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -141,7 +146,12 @@ Namespace Model.Providers.Database.MicrosoftOfficeProperty
             mySqlCommand.CommandType = CommandType.StoredProcedure
             mySqlConnection.Open()
 
-            Return mySqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return mySqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                mySqlConnection.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -159,9 +169,12 @@ Namespace Model.Providers.Database.MicrosoftOfficeProperty
             ' matched against anything in the procedure.
             mySqlCommand.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
             mySqlCommand.CommandType = CommandType.StoredProcedure
-            mySqlConnection.Open()
-            mySqlCommand.ExecuteNonQuery()
-            mySqlConnection.Close()
+            Try
+                mySqlConnection.Open()
+                mySqlCommand.ExecuteNonQuery()
+            Finally
+                mySqlConnection.Close()
+            End Try
             ' The return value remains on the parameter once ExecuteNonQuery has finished, so it
             ' can be read after the connection is closed.
             Dim result As Boolean = CBool(mySqlCommand.Parameters("@ReturnId").Value)
