@@ -56,10 +56,13 @@ Namespace Model.Providers.Database.MicrosoftOfficeProperty
 
 			SQLComm.CommandType = CommandType.StoredProcedure
 
-			SQLConn.Open()
+			Try
+				SQLConn.Open()
 
-			SQLComm.ExecuteNonQuery()
-			SQLConn.Close()
+				SQLComm.ExecuteNonQuery()
+			Finally
+				SQLConn.Close()
+			End Try
 
 			' The return value is read after Close, which works because it was filled when
 			' execution finished. Zero converts to False and any other value converts to True.
@@ -178,9 +181,14 @@ Namespace Model.Providers.Database.MicrosoftOfficeProperty
 
 			SQLConn.Open()
 
-			' CloseConnection hands this connection to the reader. Closing the reader in the
-			' caller's Finally block is the only thing that closes the connection.
-			Return SQLComm.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				' CloseConnection hands this connection to the reader. Once the reader is returned,
+				' closing it in the caller's Finally block is the only thing that closes the connection.
+				Return SQLComm.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				SQLConn.Close()
+				Throw
+			End Try
 		End Function
 
 		Private Function PropertyProfileLoadById_DR(profileId As Integer) As Microsoft.Data.SqlClient.SqlDataReader
@@ -194,7 +202,12 @@ Namespace Model.Providers.Database.MicrosoftOfficeProperty
 			SQLConn.Open()
 
 			' The connection belongs to the returned reader and closes when the reader is closed.
-			Return SQLComm.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return SQLComm.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				SQLConn.Close()
+				Throw
+			End Try
 		End Function
 
 		''' <summary>
@@ -325,7 +338,12 @@ Namespace Model.Providers.Database.MicrosoftOfficeProperty
 			SQLConn.Open()
 
 			' The connection belongs to the returned reader and closes when the reader is closed.
-			Return SQLComm.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return SQLComm.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				SQLConn.Close()
+				Throw
+			End Try
 		End Function
 
 		''' <summary>
