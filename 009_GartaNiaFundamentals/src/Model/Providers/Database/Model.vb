@@ -127,13 +127,16 @@ Namespace Model.Providers.Database
                 .Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
             End With
             CommandSQL.CommandType = CommandType.StoredProcedure
-            ConnectionSQL.Open()
-            CommandSQL.ExecuteNonQuery()
-            ' The return value lives on the command's parameter, so it can still be read after the
-            ' connection is closed.
-            ConnectionSQL.Close()
+            Try
+                ConnectionSQL.Open()
+                CommandSQL.ExecuteNonQuery()
+            Finally
+                ' The return value lives on the command's parameter, so it can still be read after the
+                ' connection is closed.
+                ConnectionSQL.Close()
+                ConnectionSQL.Dispose()
+            End Try
             Dim returnValue As Integer = CType(CommandSQL.Parameters("@ReturnId").Value, Integer)
-            ConnectionSQL.Dispose()
             ' Any nonzero return value from the procedure gives True, and zero gives False.
             Return returnValue <> 0
 
@@ -168,9 +171,9 @@ Namespace Model.Providers.Database
                 Result = System.Convert.ToInt32(CommandSQL.Parameters("@ReturnId").Value)
 
             Catch ex As Exception
-                ' Any exception is caught and reported as 0, so a caller cannot tell a failure
-                ' from a procedure that returned 0.
-                Return 0
+                ' Any exception is passed on to the caller after the Finally block closes the
+                ' connection.
+                Throw
             Finally
                 ConnectionSQL.Close()
             End Try
@@ -223,8 +226,7 @@ Namespace Model.Providers.Database
         End Function
 
         ''' <summary>
-        ''' Failures are caught and dropped, so the caller gets no sign of whether the row was
-        ''' removed.
+        ''' Failures are passed on to the caller after the connection is closed.
         ''' </summary>
         Public Overrides Sub Delete(id As Integer)
             Dim ConnectionSQL As New SqlConnection(DatabaseProvider.ConnectionString)
@@ -236,6 +238,7 @@ Namespace Model.Providers.Database
                 ConnectionSQL.Open()
                 CommandSQL.ExecuteNonQuery()
             Catch ex As Exception
+                Throw
             Finally
                 ConnectionSQL.Close()
             End Try
