@@ -51,7 +51,12 @@ Namespace Model.Providers.Database
             oDB.Open()
             ' The open connection is handed to the returned reader, and CloseConnection closes it
             ' together with the reader.
-            Return oCmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return oCmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                oDB.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -81,7 +86,12 @@ Namespace Model.Providers.Database
             oCmd.Parameters.Add("@NodeType", SqlDbType.Int).Value = CInt(nodeType)
             oCmd.CommandType = CommandType.StoredProcedure
             oDB.Open()
-            Return oCmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return oCmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                oDB.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
