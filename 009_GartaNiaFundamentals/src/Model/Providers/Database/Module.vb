@@ -42,8 +42,11 @@ Namespace Model.Providers.Database
             sqlStmd.Parameters.Add("@ModuleId", SqlDbType.Int).Value = moduleId
             sqlStmd.CommandType = CommandType.StoredProcedure
             conn.Open()
-            sqlStmd.ExecuteNonQuery()
-            conn.Close()
+            Try
+                sqlStmd.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
         End Sub
 
 
@@ -171,7 +174,12 @@ Namespace Model.Providers.Database
             conn.Open()
 
             'Execute command
-            Return sqlStmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return sqlStmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -229,7 +237,12 @@ Namespace Model.Providers.Database
 
             'Execute command
             conn.Open()
-            Return sqlStmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return sqlStmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -296,7 +309,12 @@ Namespace Model.Providers.Database
             conn.Open()
 
             'Execute command
-            Return sqlStmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return sqlStmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -357,8 +375,11 @@ Namespace Model.Providers.Database
             sqlStmd.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
             sqlStmd.CommandType = CommandType.StoredProcedure
             conn.Open()
-            sqlStmd.ExecuteNonQuery()
-            conn.Close()
+            Try
+                sqlStmd.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
             ' The parameter value is read after Close. It was already filled in when
             ' ExecuteNonQuery completed.
             CheckName = CType(sqlStmd.Parameters("@ReturnId").Value, Boolean)
