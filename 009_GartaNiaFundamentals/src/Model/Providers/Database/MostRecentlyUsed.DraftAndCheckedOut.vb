@@ -179,7 +179,12 @@ Namespace Model.Providers.Database
       cn.Open()
       ' CloseConnection ties the connection to the returned reader. The caller owns the reader and
       ' must close it to release the connection.
-      Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        cn.Close()
+        Throw
+      End Try
 
     End Function
 
@@ -196,7 +201,7 @@ Namespace Model.Providers.Database
         dr = New LoadMyDraftDocuments(LoadMyDraftDocuments_DR(numberOfDocuments))
 
         While dr.Read()
-          Dim item As MostRecentlyUsedBaseItem
+          Dim item As MostRecentlyUsedBaseItem = Nothing
 
           ' Case values 1, 3 and 0 pick the Document, File and Template item classes. The class
           ' chosen must agree with the MostRecentlyUsedType that FillProperties casts on.
@@ -236,7 +241,12 @@ Namespace Model.Providers.Database
       cmd.CommandType = CommandType.StoredProcedure
 
       cn.Open()
-      Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        cn.Close()
+        Throw
+      End Try
 
 
     End Function
@@ -424,7 +434,12 @@ Namespace Model.Providers.Database
       cmd.CommandType = CommandType.StoredProcedure
 
       cn.Open()
-      Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        cn.Close()
+        Throw
+      End Try
 
     End Function
 
@@ -688,7 +703,12 @@ Namespace Model.Providers.Database
       cmd.CommandType = CommandType.StoredProcedure
 
       cn.Open()
-      Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        cn.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
@@ -708,8 +728,11 @@ Namespace Model.Providers.Database
       cmd.CommandType = CommandType.StoredProcedure
 
       cn.Open()
-      cmd.ExecuteNonQuery()
-      cn.Close()
+      Try
+        cmd.ExecuteNonQuery()
+      Finally
+        cn.Close()
+      End Try
 
     End Sub
 
@@ -729,8 +752,11 @@ Namespace Model.Providers.Database
       cmd.CommandType = CommandType.StoredProcedure
 
       cn.Open()
-      cmd.ExecuteNonQuery()
-      cn.Close()
+      Try
+        cmd.ExecuteNonQuery()
+      Finally
+        cn.Close()
+      End Try
 
     End Sub
 
