@@ -17,6 +17,7 @@ Partial Public Class MostRecentlyUsed
 		Try
 			dr = New LoadByType(LoadByType_DR(type, number))
 			Do While dr.Read()
+				ObjectData = Nothing
 
 				Select Case dr.MostRecentlyUsedId
 					Case MostRecentlyUsedId.DocumentType
@@ -108,8 +109,11 @@ Partial Public Class MostRecentlyUsed
 		cm.CommandType = CommandType.StoredProcedure
 
 		cn.Open()
-		cm.ExecuteNonQuery()
-		cn.Close()
+		Try
+			cm.ExecuteNonQuery()
+		Finally
+			cn.Close()
+		End Try
 	End Sub
 
 	Public Overrides Sub LogUsage(ByVal type As Enums.MostRecentlyUsedId, ByVal recordId As Int32, ByVal recordString As String)
@@ -126,8 +130,11 @@ Partial Public Class MostRecentlyUsed
 		cm.CommandType = CommandType.StoredProcedure
 
 		cn.Open()
-		cm.ExecuteNonQuery()
-		cn.Close()
+		Try
+			cm.ExecuteNonQuery()
+		Finally
+			cn.Close()
+		End Try
 	End Sub
 
 	Public Overrides Sub LogUsageByList(ByVal type As Enums.MostRecentlyUsedId, ByVal recordList As String)
@@ -143,8 +150,11 @@ Partial Public Class MostRecentlyUsed
 		cm.CommandType = CommandType.StoredProcedure
 
 		cn.Open()
-		cm.ExecuteNonQuery()
-		cn.Close()
+		Try
+			cm.ExecuteNonQuery()
+		Finally
+			cn.Close()
+		End Try
 	End Sub
 
 	Private Function LoadByType_DR(ByVal type As Int32, ByVal number As Int32) As SqlDataReader
