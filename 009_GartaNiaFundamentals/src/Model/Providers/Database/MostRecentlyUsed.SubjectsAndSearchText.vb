@@ -113,9 +113,12 @@ Partial Public Class MostRecentlyUsed
         ' longer string is cut short rather than rejected.
         Command.Parameters.Add("@RecordString", SqlDbType.NVarChar, 2000).Value = recordString
         Command.CommandType = CommandType.StoredProcedure
-        Connection.Open()
-        Command.ExecuteNonQuery()
-        Connection.Close()
+        Try
+            Connection.Open()
+            Command.ExecuteNonQuery()
+        Finally
+            Connection.Close()
+        End Try
     End Sub
 
     ''' <summary>
