@@ -48,6 +48,7 @@ Namespace Model.Providers.Database
                 ' to allow for that.
                 Reader = New Database.MostRecentlyUsed.LoadMostRecentlyUsedFileFoldersOutlookMRU(LoadMostRecentlyUsedFileFoldersOutlook_DR(numberOfFileFolders))
                 While Reader.Read
+                    mru = Nothing
                     Select Case Reader.MostRecentlyUsedId
                         Case MostRecentlyUsedId.Document
                             mru = New MostRecentlyUsedDocument(DatabaseProvider)
@@ -112,7 +113,12 @@ Namespace Model.Providers.Database
             Connection.Open()
             ' With CloseConnection, closing the reader closes the connection, so no separate
             ' handle to it is kept.
-            Return Command.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return Command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                Connection.Dispose()
+                Throw
+            End Try
         End Function
 #End Region
 
@@ -155,6 +161,7 @@ Namespace Model.Providers.Database
             Try
                 Reader = New Database.MostRecentlyUsed.LoadMRUDocumentsAndFiles(LoadMostRecentlyUsedDocumentsAndFiles_DR(numberOfDocuments, numberOfFiles, False))
                 While Reader.Read
+                    mru = Nothing
                     Select Case Reader.MostRecentlyUsedType
                         Case MostRecentlyUsedId.Document
                             mru = New MostRecentlyUsedDocument(DatabaseProvider)
@@ -323,7 +330,12 @@ Namespace Model.Providers.Database
             Command.Parameters.Add("@IncludeAgendaItems", SqlDbType.Bit).Value = includeAgendaItems
             Command.CommandType = CommandType.StoredProcedure
             Connection.Open()
-            Return Command.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return Command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                Connection.Dispose()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -341,6 +353,7 @@ Namespace Model.Providers.Database
             Try
                 Reader = New Database.MostRecentlyUsed.LoadFavouriteDocumentsAndFilesSPWrapper(LoadFavouriteDocumentsAndFiles_DR(numberOfDocuments, numberOfFiles))
                 While Reader.Read
+                    mru = Nothing
                     Select Case Reader.MostRecentlyUsedType
                         Case MostRecentlyUsedId.Document
                             mru = New MostRecentlyUsedDocument(DatabaseProvider)
@@ -490,7 +503,12 @@ Namespace Model.Providers.Database
             Command.Parameters.Add("@NumberOfFiles", SqlDbType.Int).Value = numberOfFiles
             Connection.Open()
             ' The returned reader holds the open connection until it is closed.
-            Return Command.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return Command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                Connection.Dispose()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -505,6 +523,7 @@ Namespace Model.Providers.Database
             Try
                 Reader = New Database.MostRecentlyUsed.LoadMFUDocumentsAndFiles(LoadMostFrequentlyUsedDocumentsAndFiles_DR(numberOfDocuments, numberOfFiles))
                 While Reader.Read
+                    mru = Nothing
                     Select Case Reader.MostRecentlyUsedType
                         Case MostRecentlyUsedId.Document
                             mru = New MostRecentlyUsedDocument(DatabaseProvider)
