@@ -95,7 +95,7 @@ Namespace Model.Providers.Database
                   ' Both trims run only while a backslash remains after position 0, so a path with
                   ' no remaining separator is left as it is.
                   If FileNode.LocationPath.LastIndexOf("\") > 0 Then
-                    FileNode.LocationPath = FileNode.LocationPath.Substring(0, FileNode.LocationPath.LastIndexOf("\") - 1)
+                    FileNode.LocationPath = FileNode.LocationPath.Substring(0, FileNode.LocationPath.LastIndexOf("\"))
                   End If
                   If FileNode.LocationPath.LastIndexOf("\") > 0 Then
                     FileNode.LocationPath = FileNode.LocationPath.Substring(0, FileNode.LocationPath.LastIndexOf("\"))
@@ -141,7 +141,7 @@ Namespace Model.Providers.Database
                   ' For example, "Root\Unit\Sub\Case\Name" becomes "Unit\Sub".
                   FileFolderNode.LocationPath = FileFolderNode.LocationPath.Substring(FileFolderNode.LocationPath.IndexOf("\") + 1)
                   If FileFolderNode.LocationPath.LastIndexOf("\") > 0 Then
-                    FileFolderNode.LocationPath = FileFolderNode.LocationPath.Substring(0, FileFolderNode.LocationPath.LastIndexOf("\") - 1)
+                    FileFolderNode.LocationPath = FileFolderNode.LocationPath.Substring(0, FileFolderNode.LocationPath.LastIndexOf("\"))
                   End If
                   If FileFolderNode.LocationPath.LastIndexOf("\") > 0 Then
                     FileFolderNode.LocationPath = FileFolderNode.LocationPath.Substring(0, FileFolderNode.LocationPath.LastIndexOf("\"))
