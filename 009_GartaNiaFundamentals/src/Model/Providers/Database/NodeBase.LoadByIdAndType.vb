@@ -383,12 +383,18 @@ Partial Public Class NodeBase
         End If
         command.Parameters.Add("@UserId", SqlDbType.Int).Value = userId
         command.CommandType = CommandType.StoredProcedure
-        connection.Open()
+        Try
+            connection.Open()
 
-        ' CommandBehavior.CloseConnection ties the connection to the reader, so the connection is
-        ' deliberately not in a Using block. It stays open until the caller disposes the returned
-        ' reader, which OU_LoadNodeByIdAndType does through its Using block.
-        Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            ' CommandBehavior.CloseConnection ties the connection to the reader, so the connection is
+            ' deliberately not in a Using block. It stays open until the caller disposes the returned
+            ' reader, which OU_LoadNodeByIdAndType does through its Using block.
+            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            command.Dispose()
+            connection.Dispose()
+            Throw
+        End Try
     End Function
     ''' <summary>
     ''' LoadMyOrganizationalUnits.
