@@ -521,7 +521,7 @@ Namespace Model.Providers.Database
                         nodeList.Add(node)
                     End While
                 Finally
-                    dr.Close()
+                    If dr IsNot Nothing Then dr.Close()
                 End Try
             End If
             Return nodeList
