@@ -139,10 +139,15 @@ Namespace Model.Providers.Database
             Dim cn As New SqlConnection(DatabaseProvider.ConnectionString)
             Dim sqlComm As New SqlCommand("Menu_GetContactMenuRoots", cn)
             sqlComm.CommandType = CommandType.StoredProcedure
-            ' The connection must be open before ExecuteReader; it is not closed here because the
-            ' returned reader still needs it.
+            ' The connection must be open before ExecuteReader; it is closed here only if
+            ' ExecuteReader fails, because otherwise the returned reader still needs it.
             cn.Open()
-            Return sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
 
 #End Region
@@ -167,7 +172,7 @@ Namespace Model.Providers.Database
                         result.Add(ObjectData)
                     Loop
                 Finally
-                    ' Closing the wrapper here is the only cleanup for the connection opened in
+                    ' Closing the wrapper here releases the connection opened in
                     ' DocumentMenuNodeTreeLevel_DR.
                     If dr IsNot Nothing Then
                         dr.Close()
@@ -192,7 +197,12 @@ Namespace Model.Providers.Database
             Dim sqlComm As New SqlCommand("Menu_GetDocumentMenuRoots", cn)
             sqlComm.CommandType = CommandType.StoredProcedure
             cn.Open()
-            Return sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
 
 #End Region
@@ -217,7 +227,7 @@ Namespace Model.Providers.Database
                         result.Add(ObjectData)
                     Loop
                 Finally
-                    ' Closing the wrapper here is the only cleanup for the connection opened in
+                    ' Closing the wrapper here releases the connection opened in
                     ' FileMenuNodeTreeLevel_DR.
                     If dr IsNot Nothing Then
                         dr.Close()
@@ -242,7 +252,12 @@ Namespace Model.Providers.Database
             Dim sqlComm As New SqlCommand("Menu_GetFileMenuRoots", cn)
             sqlComm.CommandType = CommandType.StoredProcedure
             cn.Open()
-            Return sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
 
 #End Region
@@ -267,7 +282,7 @@ Namespace Model.Providers.Database
                         result.Add(ObjectData)
                     Loop
                 Finally
-                    ' Closing the wrapper here is the only cleanup for the connection opened in
+                    ' Closing the wrapper here releases the connection opened in
                     ' GlobalMenuNodeTreeLevel_DR.
                     If dr IsNot Nothing Then
                         dr.Close()
@@ -292,7 +307,12 @@ Namespace Model.Providers.Database
             Dim sqlComm As New SqlCommand("Menu_GetGlobalMenuRoots", cn)
             sqlComm.CommandType = CommandType.StoredProcedure
             cn.Open()
-            Return sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return sqlComm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
 
 #End Region
