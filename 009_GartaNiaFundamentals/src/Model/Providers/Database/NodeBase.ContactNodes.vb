@@ -79,6 +79,7 @@ Namespace Model.Providers.Database
                   record.Add(newItem)
                Next
             Catch ex As Exception
+               Throw
             End Try
          Else
             Throw New Exception(Label.GetLabel("@General_FunctionNotYetImplemented", DatabaseProvider))
@@ -137,6 +138,7 @@ Namespace Model.Providers.Database
                   record.Add(newItem)
                Next
             Catch ex As Exception
+               Throw
             End Try
 
          ElseIf parentType = NodeType.ContactType Then
@@ -195,6 +197,7 @@ Namespace Model.Providers.Database
                   record.Add(newItem)
                Next
             Catch ex As Exception
+               Throw
             End Try
          Else
             Throw New Exception(Label.GetLabel("@General_FunctionNotYetImplemented", DatabaseProvider))
@@ -302,9 +305,14 @@ Namespace Model.Providers.Database
          Dim cm As New SqlCommand("ContactType_LoadAllAllowed", cn)
          cm.Parameters.Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.CurrentUser.UserId
          cm.CommandType = CommandType.StoredProcedure
-         cn.Open()
-         ' The caller owns the reader and must close it to free the connection.
-         Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+         Try
+            cn.Open()
+            ' The caller owns the reader and must close it to free the connection.
+            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+         Catch
+            cn.Dispose()
+            Throw
+         End Try
       End Function
 
       Private Function LoadByContactTypeId_DR(ByVal tableId As TableId, ByVal contactTypeId As Integer) As SqlDataReader
@@ -315,8 +323,13 @@ Namespace Model.Providers.Database
          cm.Parameters.Add("@RelatedTo", SqlDbType.Int).Value = 0
 
          cm.CommandType = CommandType.StoredProcedure
-         cn.Open()
-         Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+         Try
+            cn.Open()
+            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+         Catch
+            cn.Dispose()
+            Throw
+         End Try
       End Function
 
 #End Region
@@ -366,8 +379,13 @@ Namespace Model.Providers.Database
          Dim cm As New SqlCommand("ContactType_LoadAll", cn)
          cm.Parameters.Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.CurrentUser.UserId
          cm.CommandType = CommandType.StoredProcedure
-         cn.Open()
-         Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+         Try
+            cn.Open()
+            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+         Catch
+            cn.Dispose()
+            Throw
+         End Try
       End Function
 #End Region
 
