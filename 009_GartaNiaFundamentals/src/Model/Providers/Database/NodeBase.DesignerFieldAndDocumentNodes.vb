@@ -232,9 +232,14 @@ Namespace Model.Providers.Database
             ' The enum is sent as its integer value.
             cmd.Parameters.Add("@BaseType", SqlDbType.Int).Value = fieldType
 
-            conn.Open()
+            Try
+                conn.Open()
 
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Dispose()
+                Throw
+            End Try
         End Function
 
         Private Function DocumentCreateLocation(parentId As Integer, parentType As NodeType) As GartaNiaObjectList(Of Model.Nodes.NodeBase)
@@ -366,8 +371,13 @@ Namespace Model.Providers.Database
             cmd.Parameters.Add("@ParentNodeType", SqlDbType.Int).Value = CInt(parentType)
             cmd.Parameters.Add("@TargetNodeType", SqlDbType.Int).Value = CInt(NodeType.Document)
             cmd.CommandType = CommandType.StoredProcedure
-            conn.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                conn.Open()
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Dispose()
+                Throw
+            End Try
         End Function
 
         Private Function DocumentFlowTypeNode_LoadTreeLevel(parentId As Integer, parentType As NodeType) As GartaNiaObjectList(Of Model.Nodes.NodeBase)
@@ -415,9 +425,14 @@ Namespace Model.Providers.Database
             Dim cmd As New SqlCommand("DocumentFlowType_GetDocumentFlowTypeRoots", conn) With {
                 .CommandType = CommandType.StoredProcedure}
 
-            conn.Open()
+            Try
+                conn.Open()
 
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Dispose()
+                Throw
+            End Try
         End Function
 
         Private Function DocumentsAndFilesAdministrationNode_LoadTreeLevel(parentId As Integer, parentType As NodeType, treeType As TreeType) As GartaNiaObjectList(Of Model.Nodes.NodeBase)
@@ -584,8 +599,13 @@ Namespace Model.Providers.Database
             cmd.Parameters.Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.CurrentUser.UserId
             cmd.Parameters.Add("@ParentNodeType", SqlDbType.Int).Value = CInt(parentType)
             cmd.CommandType = CommandType.StoredProcedure
-            conn.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                conn.Open()
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Dispose()
+                Throw
+            End Try
         End Function
 
 
