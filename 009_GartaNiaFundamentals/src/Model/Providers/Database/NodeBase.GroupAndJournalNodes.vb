@@ -86,10 +86,13 @@ Namespace Model.Providers.Database
 
                 Dim groupParents As New GetGroupParents(Me.GetGroupParents_DR)
                 Dim parentIds As New ArrayList
-                Do While groupParents.Read
-                    parentIds.Add(groupParents.ParentId)
-                Loop
-                groupParents.Close()
+                Try
+                    Do While groupParents.Read
+                        parentIds.Add(groupParents.ParentId)
+                    Loop
+                Finally
+                    groupParents.Close()
+                End Try
 
                 ' Only 104, 103 and 112 are passed on as @NodeTypeId. For 9 and 52 the roots are
                 ' queried with 0.
@@ -99,6 +102,7 @@ Namespace Model.Providers.Database
                 End If
 
                 Dim groupSubLevel As New GetGroupRoots(Me.GetGroupRoots_DR(idForRoots))
+                Try
 
                 Do While groupSubLevel.Read
                     Dim groupNode As New GroupNode(Me.DatabaseProvider)
@@ -133,7 +137,9 @@ Namespace Model.Providers.Database
                     End If
                 Loop
 
-                groupSubLevel.Close()
+                Finally
+                    groupSubLevel.Close()
+                End Try
 
 
                 Return nodeList
@@ -142,12 +148,16 @@ Namespace Model.Providers.Database
             ' reader's own ParentId and the caller's parentType.
             Dim groupParentsDefault As New GetGroupParents(Me.GetGroupParents_DR)
             Dim parentIdsDefault As New ArrayList
-            Do While groupParentsDefault.Read
-                parentIdsDefault.Add(groupParentsDefault.ParentId)
-            Loop
-            groupParentsDefault.Close()
+            Try
+                Do While groupParentsDefault.Read
+                    parentIdsDefault.Add(groupParentsDefault.ParentId)
+                Loop
+            Finally
+                groupParentsDefault.Close()
+            End Try
 
             Dim groupSubLevelDefault As New GetGroupSingleLevel(Me.GetGroupSingleLevel_DR(parentId))
+            Try
 
             Do While groupSubLevelDefault.Read
                 Dim groupNode As New GroupNode(Me.DatabaseProvider)
@@ -178,7 +188,9 @@ Namespace Model.Providers.Database
                 End If
             Loop
 
-            groupSubLevelDefault.Close()
+            Finally
+                groupSubLevelDefault.Close()
+            End Try
 
             Return nodeList
         End Function
@@ -262,8 +274,7 @@ Namespace Model.Providers.Database
         Private Function IconFolder_LoadRoots(ByVal parentId As Integer, ByVal parentType As NodeType) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Nodes.NodeBase)
             Dim nodeList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Nodes.NodeBase)
             Dim sqlDataReader As GetIconFolderRoots
-            ' An error raised while reading is not rethrown. The caller gets the nodes read so
-            ' far, possibly an empty list.
+            ' An error raised while reading closes the reader and is passed on to the caller.
             Try
                 sqlDataReader = New GetIconFolderRoots(Me.GetIconFolderRoots_DR)
                 Do While sqlDataReader.Read
@@ -278,7 +289,10 @@ Namespace Model.Providers.Database
                 Loop
                 sqlDataReader.Close()
             Catch
-                sqlDataReader.Close()
+                If sqlDataReader IsNot Nothing Then
+                    sqlDataReader.Close()
+                End If
+                Throw
             End Try
             Return nodeList
         End Function
@@ -304,7 +318,10 @@ Namespace Model.Providers.Database
                 Loop
                 sqlDataReader.Close()
             Catch
-                sqlDataReader.Close()
+                If sqlDataReader IsNot Nothing Then
+                    sqlDataReader.Close()
+                End If
+                Throw
             End Try
             Return nodeList
         End Function
@@ -343,7 +360,7 @@ Namespace Model.Providers.Database
         End Function
 
         ''' <summary>
-        ''' Loads the journal items below parentId. Unlike the icon folder loaders, errors propagate
+        ''' Loads the journal items below parentId. As with the icon folder loaders, errors propagate
         ''' to the caller, and Finally still closes the reader and with it the connection.
         ''' </summary>
         Private Function JournalItemNode_LoadTreeLevel(ByVal parentId As Integer, ByVal parentType As NodeType) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Nodes.NodeBase)
@@ -529,7 +546,7 @@ Namespace Model.Providers.Database
                                                                      fileViewId, _
                                                                      nextNodeId, _
                                                                      nextNodeType,
-                                                                     False,
+                                                                     isOfflineNode,
                                                                      showFormFolders,
                                                                      showShortCuts,
                                                                      showDocuments))
@@ -673,7 +690,7 @@ Namespace Model.Providers.Database
                                      ' For each node this scans the whole list again, so the
                                      ' number of comparisons grows with the square of the row
                                      ' count.
-                                     Return node.Id = searchedParentNode.Parent AndAlso node.ParentNodeType = searchedParentNode.NodeType
+                                     Return node.Id = searchedParentNode.Parent AndAlso node.NodeType = searchedParentNode.ParentNodeType
                                  End Function) Then
                     toplevelNodes.Add(searchedParentNode)
                 End If
