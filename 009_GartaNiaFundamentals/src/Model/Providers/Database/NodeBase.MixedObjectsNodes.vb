@@ -267,12 +267,18 @@ Namespace Model.Providers.Database
 							' none yet
 
 						Case TableId.File
+							node = New Model.Nodes.File(DatabaseProvider)
+							node.NodeType = NodeType.filePara
+							node.Path = GartaNia.Fundamentals.Model.PathElement.GetPathString(DatabaseProvider, MRUItem.RecordId, NodeType.filePara, False, False)
 							With CType(node, Model.Nodes.File)
 								.PermissionRootRecordId = MRUItem.PermissionRootRecordId
 								.PermissionRootTableId = MRUItem.PermissionRootTableId
 							End With
 
 						Case TableId.FileF
+							node = New Model.Nodes.FileFolder(DatabaseProvider)
+							node.NodeType = NodeType.filefYPara
+							node.Path = GartaNia.Fundamentals.Model.PathElement.GetPathString(DatabaseProvider, MRUItem.RecordId, NodeType.filefYPara, False, False)
 							With CType(node, Model.Nodes.FileFolder)
 								.PermissionRootRecordId = MRUItem.PermissionRootRecordId
 								.PermissionRootTableId = MRUItem.PermissionRootTableId
