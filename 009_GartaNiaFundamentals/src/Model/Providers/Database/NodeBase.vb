@@ -340,7 +340,7 @@ Namespace Model.Providers.Database
 						result.Add(objNode)
 					End While
 				Finally
-					dr.Close()
+					If dr IsNot Nothing Then dr.Close()
 				End Try
 			End Using
 			Return result
