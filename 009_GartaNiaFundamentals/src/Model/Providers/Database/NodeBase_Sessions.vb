@@ -138,11 +138,13 @@ Namespace Model.Providers.Database
 			cm.Parameters.Add("@Id", System.Data.SqlDbType.Int).Value = note.Id
 			cm.CommandType = System.Data.CommandType.StoredProcedure
 
-			cn.Open()
+			Try
+				cn.Open()
 
-			cm.ExecuteNonQuery()
-
-			cn.Close()
+				cm.ExecuteNonQuery()
+			Finally
+				cn.Close()
+			End Try
 
 			' The log entry takes RecordId and TableId from the note passed in. The note must
 			' carry them, not only its Id.
@@ -393,7 +395,12 @@ Namespace Model.Providers.Database
 			cn.Open()
 			' CloseConnection hands ownership of the connection to the reader. The caller must
 			' close the reader, or the connection stays open.
-			Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				cn.Close()
+				Throw
+			End Try
 		End Function
 
 
@@ -464,7 +471,12 @@ Namespace Model.Providers.Database
 			cm.CommandType = CommandType.StoredProcedure
 
 			cn.Open()
-			Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				cn.Close()
+				Throw
+			End Try
 		End Function
 
 
