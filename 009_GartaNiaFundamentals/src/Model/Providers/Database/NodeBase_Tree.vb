@@ -412,6 +412,7 @@ Namespace Model.Providers.Database
                                 .FileId = DR.FileId
                                 .FileStatusId = DR.FileStatusId
                                 .FolderType = DR.IsImageFolder
+                                .IsOffline = DR.IsOffline
                                 If .IsOffline Then
                                     .OfflineState = CType(DR.OfflineState, OfflineState)
                                 Else
