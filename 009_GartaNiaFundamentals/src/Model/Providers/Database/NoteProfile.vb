@@ -72,10 +72,13 @@ Namespace Model.Providers.Database
 			End With
 
 			cmd.CommandType = CommandType.StoredProcedure
-			conn.Open()
+			Try
+				conn.Open()
 
-			cmd.ExecuteNonQuery()
-			conn.Close()
+				cmd.ExecuteNonQuery()
+			Finally
+				conn.Close()
+			End Try
 
 			' Return parameter values stay on the command after the connection is closed, so
 			' reading here still works.
@@ -94,9 +97,11 @@ Namespace Model.Providers.Database
 			Dim objectDataList As New GartaNiaObjectList(Of Model.NoteProfile)
 
 			Dim dr As NoteProfileLoadAll
+			Dim reader As SqlClient.SqlDataReader = Nothing
 
 			Try
-				dr = New NoteProfileLoadAll(NoteProfileLoadAll_DR)
+				reader = NoteProfileLoadAll_DR()
+				dr = New NoteProfileLoadAll(reader)
 
 				While (dr.Read())
 					Dim objectData As New Model.NoteProfile(DatabaseProvider)
@@ -106,6 +111,8 @@ Namespace Model.Providers.Database
 			Finally
 				If (dr IsNot Nothing) Then
 					dr.Close()
+				ElseIf (reader IsNot Nothing) Then
+					reader.Close()
 				End If
 			End Try
 
@@ -120,8 +127,13 @@ Namespace Model.Providers.Database
 			conn.Open()
 
 			' CloseConnection ties the connection to the reader. Closing the reader closes the
-			' connection, so this method must not close conn itself.
-			Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			' connection, so this method closes conn itself only when no reader is created.
+			Try
+				Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				conn.Close()
+				Throw
+			End Try
 		End Function
 
 		Private Sub FillProperty(ByVal objectData As Model.NoteProfile, ByVal dr As NoteProfileLoadAll)
@@ -175,10 +187,13 @@ Namespace Model.Providers.Database
 			End With
 
 			cmd.CommandType = CommandType.StoredProcedure
-			conn.Open()
+			Try
+				conn.Open()
 
-			cmd.ExecuteNonQuery()
-			conn.Close()
+				cmd.ExecuteNonQuery()
+			Finally
+				conn.Close()
+			End Try
 
 			Dim result As Boolean = CType(cmd.Parameters("@ReturnResult").Value, Boolean)
 
