@@ -68,10 +68,13 @@ Namespace Model.Providers.Database
       Else
         cmd.Parameters.Add("@NoteTypeId", SqlDbType.Int).Value = noteTypeId
         cmd.CommandType = CommandType.StoredProcedure
-        conn.Open()
+        Try
+          conn.Open()
 
-        cmd.ExecuteNonQuery()
-        conn.Close()
+          cmd.ExecuteNonQuery()
+        Finally
+          conn.Close()
+        End Try
       End If
     End Sub
 
