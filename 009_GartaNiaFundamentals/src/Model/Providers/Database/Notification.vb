@@ -41,6 +41,7 @@ Namespace Model.Providers.Database
         ' task list id list. The overload below takes both from the caller.
         dr = New NotificationLoadAllByType(NotificationLoadAllByType_DR(type, filterType, tableId, recordId, Me.Provider.UserId, (-1).ToString()))
         While dr.Read()
+          o = Nothing
           ' The concrete class follows the row's type. Task and document-flow rows both become
           ' TaskNotification and keep their own type through the constructor argument.
           Select Case dr.Type
@@ -72,6 +73,7 @@ Namespace Model.Providers.Database
       Try
         dr = New NotificationLoadAllByType(NotificationLoadAllByType_DR(type, filterType, tableId, recordId, userId, taskListIdList))
         While dr.Read()
+          o = Nothing
           Select Case dr.Type
             Case Model.Notification.Notification.NotificationType.GeneralNotification
               o = New Model.Notification.GeneralNotification(Me.DatabaseProvider)
@@ -420,6 +422,7 @@ Namespace Model.Providers.Database
             .Kilometers = dr.Kilometers
             .PaymentInformation = dr.PaymentInformation
             .HasNotes = dr.HasNotes
+            .IsPrivate = dr.IsPrivate()
             .DocumentFlowTypeId = dr.DocumentFlowTypeId
 
             If result.Type = Model.Notification.Notification.NotificationType.DocumentFlowNotification Then
@@ -566,12 +569,15 @@ Namespace Model.Providers.Database
     Public Overrides Sub Move(ByVal moveTaskId As Integer, ByVal moveToId As Integer)
       Dim connection As New SqlConnection(Me.DatabaseProvider.ConnectionString)
       Dim command As New SqlCommand("Notification_Move", connection)
-      command.Parameters.Add("@TaskId", SqlDbType.Int).Value = moveTaskId
-      command.Parameters.Add("@MoveToId", SqlDbType.Int).Value = moveToId
-      command.CommandType = CommandType.StoredProcedure
-      connection.Open()
-      command.ExecuteNonQuery()
-      connection.Close()
+      Try
+        command.Parameters.Add("@TaskId", SqlDbType.Int).Value = moveTaskId
+        command.Parameters.Add("@MoveToId", SqlDbType.Int).Value = moveToId
+        command.CommandType = CommandType.StoredProcedure
+        connection.Open()
+        command.ExecuteNonQuery()
+      Finally
+        connection.Close()
+      End Try
     End Sub
 
     Private Function NotificationLoadAllByType_DR(ByVal type As Model.Notification.Notification.NotificationType, ByVal filterType As Model.Notification.Notification.FilterType, ByVal tableId As Enums.TableId, ByVal recordId As Integer, ByVal userId As Integer, ByVal taskListIdList As String) As SqlDataReader
@@ -600,6 +606,7 @@ Namespace Model.Providers.Database
       Try
         dr = New NotificationLoadAllByList(NotificationLoadAllByList_DR(taskListId, type, filterType, tableId, recordId))
         While dr.Read()
+          o = Nothing
           Select Case dr.Type
             Case Model.Notification.Notification.NotificationType.GeneralNotification
               o = New Model.Notification.GeneralNotification(Me.DatabaseProvider)
@@ -756,12 +763,15 @@ Namespace Model.Providers.Database
 
       Dim connection As New SqlConnection(Me.DatabaseProvider.ConnectionString)
       Dim command As New SqlCommand("Notification_DisableWorkflowTasks", connection)
-      command.Parameters.Add("@workflowInstanceId", SqlDbType.Int).Value = workflowInstanceId
-      command.Parameters.Add("@eventNumber", SqlDbType.Int).Value = eventNumber
-      command.CommandType = CommandType.StoredProcedure
-      connection.Open()
-      command.ExecuteNonQuery()
-      connection.Close()
+      Try
+        command.Parameters.Add("@workflowInstanceId", SqlDbType.Int).Value = workflowInstanceId
+        command.Parameters.Add("@eventNumber", SqlDbType.Int).Value = eventNumber
+        command.CommandType = CommandType.StoredProcedure
+        connection.Open()
+        command.ExecuteNonQuery()
+      Finally
+        connection.Close()
+      End Try
     End Sub
 
     ''' <summary>
@@ -807,12 +817,15 @@ Namespace Model.Providers.Database
     Public Overrides Sub Reassign(documentId As Integer, userId As Integer)
       Dim connection As New SqlConnection(Me.DatabaseProvider.ConnectionString)
       Dim command As New SqlCommand("Notification_Reassign", connection)
-      command.Parameters.Add("@DocumentId", SqlDbType.Int).Value = documentId
-      command.Parameters.Add("@UserId", SqlDbType.Int).Value = userId
-      command.CommandType = CommandType.StoredProcedure
-      connection.Open()
-      command.ExecuteNonQuery()
-      connection.Close()
+      Try
+        command.Parameters.Add("@DocumentId", SqlDbType.Int).Value = documentId
+        command.Parameters.Add("@UserId", SqlDbType.Int).Value = userId
+        command.CommandType = CommandType.StoredProcedure
+        connection.Open()
+        command.ExecuteNonQuery()
+      Finally
+        connection.Close()
+      End Try
     End Sub
 
 #Region "Classes / Structures / Enums"
