@@ -57,6 +57,7 @@ Namespace Model.Providers.Database
       ObjectData.NotificationEmailSentDatesId = dr.NotificationEmailSendDatesId
       ObjectData.SendDate = dr.SendDate
       ObjectData.UserId = dr.UserId
+      ObjectData.NotificationId = dr.NotificationId
       ObjectData.RecordId = dr.RecordId
       ObjectData.TableId = CType(dr.TableId, Enums.TableId)
       ObjectData.CurrentServerDate = dr.ServerDate
