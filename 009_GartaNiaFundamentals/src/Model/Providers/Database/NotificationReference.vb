@@ -147,6 +147,7 @@ Namespace Model.Providers.Database
       Try
         dr = New NotificationReferenceLoadByParent(NotificationReferenceLoadByParent_DR(tableId, recordId))
         While dr.Read()
+          reference = Nothing
           Select Case dr.TableId
             Case Enums.TableId.Documents
               reference = New Model.Notification.DocumentReference(DatabaseProvider)
@@ -213,7 +214,12 @@ Namespace Model.Providers.Database
 
       sqlCommand.CommandType = CommandType.StoredProcedure
       sqlConnect.Open()
-      Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        sqlConnect.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
@@ -228,7 +234,12 @@ Namespace Model.Providers.Database
 
       sqlCommand.CommandType = CommandType.StoredProcedure
       sqlConnect.Open()
-      Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        sqlConnect.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
@@ -242,7 +253,12 @@ Namespace Model.Providers.Database
 
       sqlCommand.CommandType = CommandType.StoredProcedure
       sqlConnect.Open()
-      Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        sqlConnect.Close()
+        Throw
+      End Try
     End Function
     '- - - - - - - - - - - - - - - - - - - - - - - - - - 
     Private Class NotificationReferenceLoadById
