@@ -217,7 +217,12 @@ Namespace Model.Providers.Database
             Dim Comm As New SqlCommand("NotificationReminder_SelectToRemind", Conn)
             Comm.CommandType = Data.CommandType.StoredProcedure
             Conn.Open()
-            Return Comm.ExecuteReader(Data.CommandBehavior.CloseConnection)
+            Try
+                Return Comm.ExecuteReader(Data.CommandBehavior.CloseConnection)
+            Catch
+                Conn.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -230,7 +235,12 @@ Namespace Model.Providers.Database
             Comm.Parameters.Add("@ReminderId", Data.SqlDbType.Int).Value = reminderId
             Comm.CommandType = Data.CommandType.StoredProcedure
             Conn.Open()
-            Return Comm.ExecuteReader(Data.CommandBehavior.CloseConnection)
+            Try
+                Return Comm.ExecuteReader(Data.CommandBehavior.CloseConnection)
+            Catch
+                Conn.Close()
+                Throw
+            End Try
         End Function
 
         Private Function NotificationReminderSelectByNotificationId_DR(ByVal notificationId As Integer) As SqlDataReader
@@ -239,7 +249,12 @@ Namespace Model.Providers.Database
             Comm.Parameters.Add("@notificationId", Data.SqlDbType.Int).Value = notificationId
             Comm.CommandType = Data.CommandType.StoredProcedure
             Conn.Open()
-            Return Comm.ExecuteReader(Data.CommandBehavior.CloseConnection)
+            Try
+                Return Comm.ExecuteReader(Data.CommandBehavior.CloseConnection)
+            Catch
+                Conn.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
