@@ -87,7 +87,12 @@ Namespace Model.Providers.Database
             Dim Comm As New SqlCommand("NotificationReminderLog_SelectAll", Conn)
             Comm.CommandType = Data.CommandType.StoredProcedure
             Conn.Open()
-            Return Comm.ExecuteReader(Data.CommandBehavior.CloseConnection)
+            Try
+                Return Comm.ExecuteReader(Data.CommandBehavior.CloseConnection)
+            Catch
+                Conn.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
