@@ -53,7 +53,12 @@ Namespace Model.Providers.Database
          cmd.CommandType = CommandType.StoredProcedure
          cmd.Parameters.Add("@NumberSeriesId", SqlDbType.Int).Value = NumberSeriesId
          conn.Open()
-         Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+         Try
+            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+         Catch
+            conn.Close()
+            Throw
+         End Try
       End Function
 
       Private Sub FillProperties(ByVal ObjectData As Model.NumberSeriesYear, ByVal dr As NumberSeriesYearLoadByNumberSeries)
@@ -91,7 +96,12 @@ Namespace Model.Providers.Database
          cmd.Parameters.Add("@NumberSeriesId", SqlDbType.Int).Value = NumberSeriesId
          cmd.Parameters.Add("@Year", SqlDbType.Int).Value = year
          conn.Open()
-         Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+         Try
+            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+         Catch
+            conn.Close()
+            Throw
+         End Try
       End Function
 
       Private Sub FillProperties(ByVal ObjectData As Model.NumberSeriesYear, ByVal dr As NumberSeriesYearLoadByNumberSeriesAndYear)
