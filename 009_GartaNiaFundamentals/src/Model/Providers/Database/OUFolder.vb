@@ -36,9 +36,12 @@ Namespace Model.Providers.Database
             Dim cm As New SqlClient.SqlCommand("OUFolder_DeleteById", cn)
             cm.Parameters.Add("@OUFolderId", SqlDbType.Int).Value = ouFolderId
             cm.CommandType = CommandType.StoredProcedure
-            cn.Open()
-            cm.ExecuteNonQuery()
-            cn.Close()
+            Try
+                cn.Open()
+                cm.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
         End Sub
 
         ''' <summary>
@@ -119,9 +122,12 @@ Namespace Model.Providers.Database
             cm.Parameters.Add("@OUFolderId", SqlDbType.Int).Value = id
             cm.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
             cm.CommandType = CommandType.StoredProcedure
-            cn.Open()
-            cm.ExecuteNonQuery()
-            cn.Close()
+            Try
+                cn.Open()
+                cm.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
             ' The Integer return value converts to Boolean: 0 gives False, any other value gives
             ' True.
             Dim boolReturnValue As Boolean = cm.Parameters("@ReturnId").Value
@@ -167,9 +173,12 @@ Namespace Model.Providers.Database
             cm.Parameters.Add("@Move2Id", SqlDbType.Int).Value = moveToId
             cm.Parameters.Add("@NodeType", SqlDbType.Int).Value = CInt(moveToNodeType)
             cm.CommandType = CommandType.StoredProcedure
-            cn.Open()
-            cm.ExecuteNonQuery()
-            cn.Close()
+            Try
+                cn.Open()
+                cm.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
 
             ' Records the destination node, not the moved folder.
             MostRecentlyUsedBaseItem.LogMoveUsage(DatabaseProvider, moveToNodeType, moveToId)
@@ -222,9 +231,12 @@ Namespace Model.Providers.Database
             cm.Parameters.Add("@ApplicationName", SqlDbType.NVarChar, 255).Value = OUFolder.ApplicationName
             cm.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
             cm.CommandType = CommandType.StoredProcedure
-            cn.Open()
-            cm.ExecuteNonQuery()
-            cn.Close()
+            Try
+                cn.Open()
+                cm.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
 
             Dim id As Integer = cm.Parameters("@ReturnId").Value
 
@@ -254,9 +266,12 @@ Namespace Model.Providers.Database
             cm.Parameters.Add("@TreeNodeFont", SqlDbType.Xml).Value = OUFolder.TreeNodeFontString
             cm.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
             cm.CommandType = CommandType.StoredProcedure
-            cn.Open()
-            cm.ExecuteNonQuery()
-            cn.Close()
+            Try
+                cn.Open()
+                cm.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
 
             Dim id As Integer = cm.Parameters("@ReturnId").Value
 
