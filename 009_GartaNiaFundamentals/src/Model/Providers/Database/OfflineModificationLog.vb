@@ -96,8 +96,11 @@ Namespace Model.Providers.Database
             oCmd.Parameters.Add("@UserId", SqlDbType.Int).Value = userId
             oCmd.CommandType = CommandType.StoredProcedure
             oDB.Open()
-            oCmd.ExecuteNonQuery()
-            oDB.Close()
+            Try
+                oCmd.ExecuteNonQuery()
+            Finally
+                oDB.Close()
+            End Try
         End Sub
 #End Region
 
