@@ -143,7 +143,12 @@ Namespace Model.Providers.Database.OneDrive
 			cm.CommandType = CommandType.StoredProcedure
 			cn.Open()
 
-			Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				cn.Close()
+				Throw
+			End Try
 
 		End Function
 
@@ -191,7 +196,12 @@ Namespace Model.Providers.Database.OneDrive
 			cm.CommandType = CommandType.StoredProcedure
 			cn.Open()
 
-			Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				cn.Close()
+				Throw
+			End Try
 
 		End Function
 
@@ -239,7 +249,12 @@ Namespace Model.Providers.Database.OneDrive
 			cm.CommandType = CommandType.StoredProcedure
 			cn.Open()
 
-			Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				cn.Close()
+				Throw
+			End Try
 
 		End Function
 
