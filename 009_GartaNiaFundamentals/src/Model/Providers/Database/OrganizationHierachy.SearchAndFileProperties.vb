@@ -84,6 +84,7 @@ Namespace Model.Providers.Database
 
             cmd.Connection.Open()
             Dim reader As PerformSearch_Wrapper
+            Dim searchCompleted As Boolean = False
 
             Try
                 Dim documentIdList As New List(Of Integer)
@@ -169,6 +170,7 @@ Namespace Model.Providers.Database
                 ' The timing item is inserted only after sorting so it stays at index 0, where the
                 ' Finally block reads it back.
                 result.Insert(0, hoveredNode)
+                searchCompleted = True
             Catch ex As Exception
                 If reader IsNot Nothing Then
                     reader.Close()
@@ -181,28 +183,31 @@ Namespace Model.Providers.Database
                 If reader IsNot Nothing Then
                     reader.Close()
                 End If
+                conn.Close()
 
-                ' SqlClient fills output parameters only once the reader is closed. That is why
-                ' the reader is closed above before @EngineTime and @MoreResultsPresent are read.
-                Dim endTime As Date = CDate(cmd.Parameters("@EngineTime").Value)
+                If searchCompleted Then
+                    ' SqlClient fills output parameters only once the reader is closed. That is why
+                    ' the reader is closed above before @EngineTime and @MoreResultsPresent are read.
+                    Dim endTime As Date = CDate(cmd.Parameters("@EngineTime").Value)
 
-                ' Only the minutes, seconds and milliseconds of the engine time are counted, so an
-                ' engine time of an hour or more wraps around. For 00:01:02.345 this gives 345 +
-                ' 2000 + 60000 = 62345 ms.
-                Dim engingeTimeMiliSeconds As Long = endTime.Millisecond + (endTime.Second * 1000L) + (endTime.Minute * 60L * 1000L)
+                    ' Only the minutes, seconds and milliseconds of the engine time are counted, so an
+                    ' engine time of an hour or more wraps around. For 00:01:02.345 this gives 345 +
+                    ' 2000 + 60000 = 62345 ms.
+                    Dim engingeTimeMiliSeconds As Long = endTime.Millisecond + (endTime.Second * 1000L) + (endTime.Minute * 60L * 1000L)
 
-                If result IsNot Nothing AndAlso result.Count > 0 Then
-                    ' Measured time minus engine time gives the remaining overhead. With 2500 ms
-                    ' measured and 2100 ms reported by the engine, this is 400. Long.Parse
-                    ' requires result(0) to be the timing item with a numeric DisplayName.
-                    Dim totalTime As Long = Long.Parse(result(0).DisplayName) - engingeTimeMiliSeconds
+                    If result IsNot Nothing AndAlso result.Count > 0 Then
+                        ' Measured time minus engine time gives the remaining overhead. With 2500 ms
+                        ' measured and 2100 ms reported by the engine, this is 400. Long.Parse
+                        ' requires result(0) to be the timing item with a numeric DisplayName.
+                        Dim totalTime As Long = Long.Parse(result(0).DisplayName) - engingeTimeMiliSeconds
 
-                    ' The first item ends up holding "overhead,engine", for example "400,2100".
-                    result(0).DisplayName = totalTime.ToString() & "," & engingeTimeMiliSeconds.ToString()
+                        ' The first item ends up holding "overhead,engine", for example "400,2100".
+                        result(0).DisplayName = totalTime.ToString() & "," & engingeTimeMiliSeconds.ToString()
+                    End If
+
+                    'for later use when con and cmd are out of scope
+                    search.MoreResultsPresent = CBool(cmd.Parameters("@MoreResultsPresent").Value)
                 End If
-
-                'for later use when con and cmd are out of scope
-                search.MoreResultsPresent = CBool(cmd.Parameters("@MoreResultsPresent").Value)
             End Try
 
             Return result
@@ -616,7 +621,7 @@ Namespace Model.Providers.Database
                     ' The > 0 guard leaves the summary unchanged when no backslash remains after
                     ' the first segment is removed.
                     If .Summary.LastIndexOf("\") > 0 Then
-                        .Summary = .Summary.Substring(0, .Summary.LastIndexOf("\") - 1)
+                        .Summary = .Summary.Substring(0, .Summary.LastIndexOf("\"))
                     End If
                     If .Summary.LastIndexOf("\") > 0 Then
                         .Summary = .Summary.Substring(0, .Summary.LastIndexOf("\"))
