@@ -526,7 +526,7 @@ Namespace Model.Providers.Database
                         ' becomes "Case\Folder\doc".
                         .Summary = .Summary.Substring(.Summary.IndexOf("\") + 1)
                         If .Summary.LastIndexOf("\") > 0 Then
-                            .Summary = .Summary.Substring(0, .Summary.LastIndexOf("\") - 1)
+                            .Summary = .Summary.Substring(0, .Summary.LastIndexOf("\"))
                         End If
                         If .Summary.LastIndexOf("\") > 0 Then
                             .Summary = .Summary.Substring(0, .Summary.LastIndexOf("\"))
