@@ -360,7 +360,7 @@ Namespace Model.Providers.Database
             ' returns -1, so the whole string is kept.
             .Summary = .Summary.Substring(.Summary.IndexOf("\") + 1)
             If .Summary.LastIndexOf("\") > 0 Then
-              .Summary = .Summary.Substring(0, .Summary.LastIndexOf("\") - 1)
+              .Summary = .Summary.Substring(0, .Summary.LastIndexOf("\"))
             End If
             ' Cuts the last remaining segment once more, but only if a backslash is still past
             ' index 0.
@@ -509,7 +509,7 @@ Namespace Model.Providers.Database
             ' Drops the leading root segment; without any backslash the string is kept whole.
             .Summary = .Summary.Substring(.Summary.IndexOf("\") + 1)
             If .Summary.LastIndexOf("\") > 0 Then
-              .Summary = .Summary.Substring(0, .Summary.LastIndexOf("\") - 1)
+              .Summary = .Summary.Substring(0, .Summary.LastIndexOf("\"))
             End If
             ' Final trim of the last segment when a backslash remains past index 0.
             If .Summary.LastIndexOf("\") > 0 Then
@@ -607,7 +607,7 @@ Namespace Model.Providers.Database
             ' Drops the leading root segment; a string with no backslash is kept whole.
             .Summary = .Summary.Substring(.Summary.IndexOf("\") + 1)
             If .Summary.LastIndexOf("\") > 0 Then
-              .Summary = .Summary.Substring(0, .Summary.LastIndexOf("\") - 1)
+              .Summary = .Summary.Substring(0, .Summary.LastIndexOf("\"))
             End If
             ' Final trim of the last segment when a backslash remains past index 0.
             If .Summary.LastIndexOf("\") > 0 Then
