@@ -139,7 +139,7 @@ Namespace Model.Providers.Database
 						' backslash, IndexOf gives -1, so the whole string is kept.
 						.Summary = .Summary.Substring(.Summary.IndexOf("\") + 1)
 						If .Summary.LastIndexOf("\") > 0 Then
-							.Summary = .Summary.Substring(0, .Summary.LastIndexOf("\") - 1)
+							.Summary = .Summary.Substring(0, .Summary.LastIndexOf("\"))
 						End If
 						If .Summary.LastIndexOf("\") > 0 Then
 							.Summary = .Summary.Substring(0, .Summary.LastIndexOf("\"))
@@ -238,7 +238,7 @@ Namespace Model.Providers.Database
 					' because IndexOf returns -1 and the start becomes 0.
 					.Description = .Description.Substring(.Description.IndexOf("\") + 1)
 					If .Description.LastIndexOf("\") > 0 Then
-						.Description = .Description.Substring(0, .Description.LastIndexOf("\") - 1)
+						.Description = .Description.Substring(0, .Description.LastIndexOf("\"))
 					End If
 					If .Description.LastIndexOf("\") > 0 Then
 						.Description = .Description.Substring(0, .Description.LastIndexOf("\"))
@@ -316,7 +316,7 @@ Namespace Model.Providers.Database
 					' Drops the first path segment. A path without a backslash is kept whole.
 					.Summary = .Summary.Substring(.Summary.IndexOf("\") + 1)
 					If .Summary.LastIndexOf("\") > 0 Then
-						.Summary = .Summary.Substring(0, .Summary.LastIndexOf("\") - 1)
+						.Summary = .Summary.Substring(0, .Summary.LastIndexOf("\"))
 					End If
 					If .Summary.LastIndexOf("\") > 0 Then
 						.Summary = .Summary.Substring(0, .Summary.LastIndexOf("\"))
@@ -397,7 +397,7 @@ Namespace Model.Providers.Database
 						' document overload.
 						.Summary = .Summary.Substring(.Summary.IndexOf("\") + 1)
 						If .Summary.LastIndexOf("\") > 0 Then
-							.Summary = .Summary.Substring(0, .Summary.LastIndexOf("\") - 1)
+							.Summary = .Summary.Substring(0, .Summary.LastIndexOf("\"))
 						End If
 						If .Summary.LastIndexOf("\") > 0 Then
 							.Summary = .Summary.Substring(0, .Summary.LastIndexOf("\"))
