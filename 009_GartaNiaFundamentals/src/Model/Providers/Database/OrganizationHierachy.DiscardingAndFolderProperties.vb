@@ -62,7 +62,7 @@ Namespace Model.Providers.Database
                         ' This line and the next each shorten the path at its last backslash. They
                         ' run only while that backslash is past position 0, so the Substring
                         ' length never goes negative.
-                        If .Summary.LastIndexOf("\") > 0 Then .Summary = .Summary.Substring(0, .Summary.LastIndexOf("\") - 1)
+                        If .Summary.LastIndexOf("\") > 0 Then .Summary = .Summary.Substring(0, .Summary.LastIndexOf("\"))
                         If .Summary.LastIndexOf("\") > 0 Then .Summary = .Summary.Substring(0, .Summary.LastIndexOf("\"))
                     Else
                         .Summary = dr.Summary
@@ -129,7 +129,7 @@ Namespace Model.Providers.Database
                     If .Discarded OrElse .AutomaticDiscardingConflict Then
                         .Description = GartaNia.Fundamentals.Model.PathElement.GetPathString(Me.DatabaseProvider, .Id, NodeType.FileFolder, Nothing, Nothing)
                         .Description = .Description.Substring(.Description.IndexOf("\") + 1)
-                        If .Description.LastIndexOf("\") > 0 Then .Description = .Description.Substring(0, .Description.LastIndexOf("\") - 1)
+                        If .Description.LastIndexOf("\") > 0 Then .Description = .Description.Substring(0, .Description.LastIndexOf("\"))
                         If .Description.LastIndexOf("\") > 0 Then .Description = .Description.Substring(0, .Description.LastIndexOf("\"))
                     Else
                         .Description = dr.Description
@@ -184,7 +184,7 @@ Namespace Model.Providers.Database
                     If .Discarded Then
                         .Summary = GartaNia.Fundamentals.Model.PathElement.GetPathString(Me.DatabaseProvider, .Id, NodeType.Document, Nothing, Nothing)
                         .Summary = .Summary.Substring(.Summary.IndexOf("\") + 1)
-                        If .Summary.LastIndexOf("\") > 0 Then .Summary = .Summary.Substring(0, .Summary.LastIndexOf("\") - 1)
+                        If .Summary.LastIndexOf("\") > 0 Then .Summary = .Summary.Substring(0, .Summary.LastIndexOf("\"))
                         If .Summary.LastIndexOf("\") > 0 Then .Summary = .Summary.Substring(0, .Summary.LastIndexOf("\"))
                     Else
                         ' A non-empty Description takes precedence over the stored Summary.
@@ -252,7 +252,7 @@ Namespace Model.Providers.Database
                             End If
                         Else
                             .Summary = .Summary.Substring(.Summary.IndexOf("\") + 1)
-                            If .Summary.LastIndexOf("\") > 0 Then .Summary = .Summary.Substring(0, .Summary.LastIndexOf("\") - 1)
+                            If .Summary.LastIndexOf("\") > 0 Then .Summary = .Summary.Substring(0, .Summary.LastIndexOf("\"))
                             If .Summary.LastIndexOf("\") > 0 Then .Summary = .Summary.Substring(0, .Summary.LastIndexOf("\"))
                         End If
                     End If
@@ -300,7 +300,7 @@ Namespace Model.Providers.Database
                     .PublicAccess = dr.PublicAccess
                     .ShowIconInGreyTone = dr.ShowIconInGreyTone
                     .ShowDocumentAsConfidential = dr.ShowConfidentialIcon
-                    .PACReferenceId = dr.PACReferenceiId
+                    .PACReferenceId = dr.PACReferenceId
                     .AgendaItemId = dr.AgendaItemId
                     .UseAsSource = dr.UseAsSource
                     .Viewed = dr.Viewed
@@ -432,7 +432,7 @@ Namespace Model.Providers.Database
                         ' path at its last backslash twice. Each shortening runs only while that
                         ' backslash is past position 0.
                         .Summary = .Summary.Substring(.Summary.IndexOf("\") + 1)
-                        If .Summary.LastIndexOf("\") > 0 Then .Summary = .Summary.Substring(0, .Summary.LastIndexOf("\") - 1)
+                        If .Summary.LastIndexOf("\") > 0 Then .Summary = .Summary.Substring(0, .Summary.LastIndexOf("\"))
                         If .Summary.LastIndexOf("\") > 0 Then .Summary = .Summary.Substring(0, .Summary.LastIndexOf("\"))
                     End If
                 End If
