@@ -317,7 +317,7 @@ Partial Public Class OrganizationHierachy
                     .Summary = .Summary.Substring(.Summary.IndexOf("\") + 1)
 
                     If .Summary.LastIndexOf("\") > 0 Then
-                        .Summary = .Summary.Substring(0, .Summary.LastIndexOf("\") - 1)
+                        .Summary = .Summary.Substring(0, .Summary.LastIndexOf("\"))
                     End If
 
                     ' Drops the trailing segment when a backslash remains past position 0. A
