@@ -103,8 +103,13 @@ Namespace Model.Providers.Database
             Command.Parameters.Add("@showAllDocumentsInCase", SqlDbType.Bit).Value = showAllDocumentsInCase
 
             Command.CommandType = CommandType.StoredProcedure
-            connection.Open()
-            Return Command.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                connection.Open()
+                Return Command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connection.Close()
+                Throw
+            End Try
         End Function
 
 
