@@ -552,7 +552,7 @@ Namespace Model.Providers.Database
                         ' This drops the first path segment, so "R\A\B" becomes "A\B". Without a
                         ' backslash, IndexOf returns -1 and the whole string is kept.
                         .Summary = .Summary.Substring(.Summary.IndexOf("\") + 1)
-                        If .Summary.LastIndexOf("\") > 0 Then .Summary = .Summary.Substring(0, .Summary.LastIndexOf("\") - 1)
+                        If .Summary.LastIndexOf("\") > 0 Then .Summary = .Summary.Substring(0, .Summary.LastIndexOf("\"))
                         If .Summary.LastIndexOf("\") > 0 Then .Summary = .Summary.Substring(0, .Summary.LastIndexOf("\"))
                     End If
                 End If
