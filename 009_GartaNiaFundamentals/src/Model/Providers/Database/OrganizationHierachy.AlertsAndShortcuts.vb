@@ -392,19 +392,21 @@ Namespace Model.Providers.Database
       connection.Open()
       dr = command.ExecuteReader(CommandBehavior.CloseConnection)
 
-      While dr.Read()
+      Try
+        While dr.Read()
 
-        nodeId = CInt(dr("NodeId"))
-        relatedNodeType = CType(CInt(dr("NodeType")), Enums.NodeType)
+          nodeId = CInt(dr("NodeId"))
+          relatedNodeType = CType(CInt(dr("NodeType")), Enums.NodeType)
 
-        ' Each row triggers a separate LoadById call while this reader still holds its connection
-        ' open.
-        List.Add(LoadById(nodeId, relatedNodeType, 0, 0, 0, "", "", "", False))
+          ' Each row triggers a separate LoadById call while this reader still holds its connection
+          ' open.
+          List.Add(LoadById(nodeId, relatedNodeType, 0, 0, 0, "", "", "", False))
 
-      End While
-
-      ' Also closes the connection, because the reader was opened with CloseConnection.
-      dr.Close()
+        End While
+      Finally
+        ' Also closes the connection, because the reader was opened with CloseConnection.
+        dr.Close()
+      End Try
 
       Return List
 
