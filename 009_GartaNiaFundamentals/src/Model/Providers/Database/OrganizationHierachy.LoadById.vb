@@ -10,8 +10,8 @@ Namespace Model.Providers.Database
     Inherits GartaNia.Fundamentals.Model.Providers.OrganizationHierachy
 
     Public Function SelectJournalItemsNyJournalId_DR(parentId As Integer) As SqlClient.SqlDataReader
-      ' This method does not dispose the connection. Ownership passes to the reader returned
-      ' below.
+      ' On success this method does not dispose the connection. Ownership passes to the reader
+      ' returned below.
       Dim DBConnection As SqlClient.SqlConnection = New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
       Dim command As New SqlClient.SqlCommand("JournalTree_SelectByParentId", DBConnection)
       command.Parameters.Add("@ParentId", SqlDbType.Int).Value = parentId
@@ -19,9 +19,15 @@ Namespace Model.Providers.Database
       command.CommandType = CommandType.StoredProcedure
       DBConnection.Open()
       ' CloseConnection hands the open connection to the returned reader: the caller must close or
-      ' dispose the reader, or the connection stays open. Nothing here closes it if ExecuteReader
-      ' throws.
-      Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      ' dispose the reader, or the connection stays open. If ExecuteReader throws, the command and
+      ' connection are disposed here.
+      Try
+        Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        command.Dispose()
+        DBConnection.Dispose()
+        Throw
+      End Try
     End Function
 
     Public Overrides Function LoadById(ByVal id As Integer, ByVal type As Enums.NodeType, ByVal localOffsetHoursSummer As Integer, ByVal localOffsetHoursWinter As Integer, ByVal explorerViewId As Integer, ByVal dateFormat As String, ByVal timeFormat As String, ByVal cultureName As String, ByVal isAgendaItem As Boolean) As HierachyItems.Organization.OrganizationItem
