@@ -581,8 +581,14 @@ Namespace Model.Providers.Database
             command.Parameters.Add("@userId", SqlDbType.Int).Value = DatabaseProvider.UserId
 
             command.CommandType = CommandType.StoredProcedure
-            connection.Open()
-            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                connection.Open()
+                Return command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                command.Dispose()
+                connection.Dispose()
+                Throw
+            End Try
 
         End Function
 
