@@ -56,6 +56,7 @@ Namespace Model.Providers.Database
                     ' The sorting column's ValuePattern is handed to the query as the group name;
                     ' it stays empty when there is no sorting column.
                     groupName = sortingColumn.ValuePattern
+                    isNumeric = sortingColumn.IsNumeric
                 End If
 
                 dr = New OrganizationHierachy_LoadFilesByParent(OrganizationHierachy_LoadFilesByParent_DR(parentId, parentType, fileViewId, nextNodeId, nextNodeType, isOffline, groupName))
