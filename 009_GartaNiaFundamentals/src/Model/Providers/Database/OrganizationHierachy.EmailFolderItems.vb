@@ -435,11 +435,11 @@ Namespace Model.Providers.Database
                             Next
 
                             If emailDocumentListForDate.Count > 0 AndAlso emailGroupItem.DatePeriod = datePeriod Then
-                                ' Only emails with InEmailGroup = 0 and a Subject equal to the
-                                ' requested subject are returned. The gathering above marks every
+                                ' Only gathered emails whose EmailSubject equals the requested
+                                ' subject are returned. The gathering above marks every
                                 ' collected email as part of a conversation, not only the returned
                                 ' ones.
-                                oUItemList.AddRange((From email As HierarchyItem In emailDocumentListForDate Where DirectCast(email, Organization.Document).InEmailGroup = 0 AndAlso DirectCast(email, Organization.Document).Subject = subject Select email))
+                                oUItemList.AddRange((From email As HierarchyItem In emailDocumentListForDate Where DirectCast(email, Organization.Document).EmailSubject = subject Select email))
                                 Exit For
                             End If
                         Next
