@@ -317,7 +317,7 @@ Namespace Model.Providers.Database
 
                     ' The pattern is greedy and strips everything from the first "(" to the last
                     ' ")" in the token, e.g. "Name (details)" becomes "Name".
-                    item = rgx.Replace(item, "").TrimEnd()
+                    item = rgx.Replace(item, "").Trim()
 
                     If counter >= 2 Then
                         Exit For
