@@ -74,7 +74,7 @@ Namespace Model.Providers.Database
 
                 Case BuiltInField.CreatedDateTime
                     If Not document Is Nothing Then
-                        Dim culture As New System.Globalization.CultureInfo("en-GB")
+                        Dim culture As System.Globalization.CultureInfo = System.Globalization.CultureInfo.CurrentCulture
                         Dim createdDate As Date = GartaNiaDate.AddLocalOffsetHours(document.Created, localOffsetHoursSummer, localOffsetHoursWinter)
                         ' The date part uses dateFormat and the time part uses timeFormat, joined
                         ' by one space. With "dd.MM.yyyy" and "HH:mm", the result is
@@ -438,7 +438,7 @@ Namespace Model.Providers.Database
                     If Not document Is Nothing Then
                         ' Collapses line breaks in the document description the same way as the
                         ' Description case.
-                        Return document.Description.Replace(ControlChars.NewLine, " ").Replace("  ", " ")
+                        Return If(document.Description, String.Empty).Replace(ControlChars.NewLine, " ").Replace("  ", " ")
                     Else
                         Return String.Empty
                     End If
@@ -557,6 +557,7 @@ Namespace Model.Providers.Database
                                 ' Companies, contacts and users get a type label here. Groups are
                                 ' not matched in this case.
                                 For Each part In document.Details.Parts(False, False, False)
+                                    partTypeName = String.Empty
                                     If part.PartTableId = TableId.Companies Then
                                         partTypeName = Fundamentals.Label.GetLabel("@AddressBook_Company", provider)
                                     ElseIf part.PartTableId = TableId.Contacts Then
@@ -671,7 +672,7 @@ Namespace Model.Providers.Database
                     If Not file Is Nothing Then
                         ' Collapses line breaks in the case summary the same way as the
                         ' Description case.
-                        Return file.Summary.Replace(ControlChars.NewLine, " ").Replace("  ", " ")
+                        Return If(file.Summary, String.Empty).Replace(ControlChars.NewLine, " ").Replace("  ", " ")
                     Else
                         Return String.Empty
                     End If
@@ -701,6 +702,7 @@ Namespace Model.Providers.Database
                                 ' Uses the same part formatting as RecipientText, applied to the
                                 ' parts of a case.
                                 For Each part In file.Details.Parts(False)
+                                    partTypeName = String.Empty
                                     If part.PartTableId = TableId.Companies Then
                                         partTypeName = Fundamentals.Label.GetLabel("@AddressBook_Company", provider)
                                     ElseIf part.PartTableId = TableId.Contacts Then
