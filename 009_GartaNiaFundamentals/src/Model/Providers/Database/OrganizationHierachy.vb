@@ -72,9 +72,12 @@ Namespace Model.Providers.Database
             Command.Parameters.Add("@NewName", SqlDbType.NVarChar, 255).Value = newName
             Command.Parameters.Add("@UserId", SqlDbType.NVarChar, 255).Value = Me.DatabaseProvider.UserId
             Command.CommandType = CommandType.StoredProcedure
-            Connection.Open()
-            Command.ExecuteNonQuery()
-            Connection.Close()
+            Try
+                Connection.Open()
+                Command.ExecuteNonQuery()
+            Finally
+                Connection.Close()
+            End Try
             ' The database rename runs first and its connection is closed. Only then is the
             ' document reloaded and any linked agenda item given the same title. That title is
             ' saved without a history entry, and only when AgendaItemId is above zero and the
