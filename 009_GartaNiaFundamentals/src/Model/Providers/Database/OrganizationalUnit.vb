@@ -256,9 +256,12 @@ Namespace Model.Providers.Database
 			sqlCommand.Parameters.Add("@Id", SqlDbType.Int).value = organizationalUnitId
 			sqlCommand.CommandType = CommandType.StoredProcedure
 
-			sqlConnection.Open()
-			sqlCommand.ExecuteNonQuery()
-			sqlConnection.Close()
+			Try
+				sqlConnection.Open()
+				sqlCommand.ExecuteNonQuery()
+			Finally
+				sqlConnection.Close()
+			End Try
 
 		End Sub
 
@@ -398,9 +401,12 @@ Namespace Model.Providers.Database
 			sqlCommand.Parameters.Add("@Move2OuId", SqlDbType.Int).value = moveToId
 			sqlCommand.CommandType = CommandType.StoredProcedure
 
-			sqlConnection.Open()
-			sqlCommand.ExecuteNonQuery()
-			sqlConnection.Close()
+			Try
+				sqlConnection.Open()
+				sqlCommand.ExecuteNonQuery()
+			Finally
+				sqlConnection.Close()
+			End Try
 
 			' Usage is logged for the destination id, not for the moved unit.
 			Model.UsageLists.MostRecentlyUsedBaseItem.LogMoveUsage(DatabaseProvider, NodeType.OrganizationalUnit, moveToId)
