@@ -117,7 +117,12 @@ Public NotInheritable Class OutlookAppointment
     cm.CommandType = CommandType.StoredProcedure
 
     cn.Open()
-    Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+    Try
+      Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+    Catch
+      cn.Close()
+      Throw
+    End Try
 
   End Function
 
