@@ -55,8 +55,13 @@ Public Class OutlookExclusion
     Dim cm As New SqlClient.SqlCommand("OutlookExclusion_LoadAll", cn)
     cm.CommandType = CommandType.StoredProcedure
 
-    cn.Open()
-    Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+    Try
+      cn.Open()
+      Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+    Catch
+      cn.Dispose()
+      Throw
+    End Try
   End Function
 
   Private Class OutlookExclusionLoad_All
