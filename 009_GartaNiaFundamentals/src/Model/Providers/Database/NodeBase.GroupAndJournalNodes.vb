@@ -403,7 +403,13 @@ Namespace Model.Providers.Database
             Con.Open()
             ' Execute the command
             Dim Dr As SqlClient.SqlDataReader
-            Dr = Com.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Dr = Com.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                Com.Dispose()
+                Con.Dispose()
+                Throw
+            End Try
 
             Return Dr
         End Function
