@@ -244,7 +244,7 @@ Namespace Model.Providers.Database
 			Dim partsToBeUpdated As New GartaNiaObjectList(Of Model.MailList.DocumentMailListPart)
 			Dim partsToBeInserted As New GartaNiaObjectList(Of Model.MailList.DocumentMailListPart)
 
-			Model.GartaNiaObjectList(Of Model.MailList.DocumentMailListPart).CompareLists(dbParts, guiParts, partsToBeDeleted, partsToBeUpdated, partsToBeInserted)
+			Model.GartaNiaObjectList(Of Model.MailList.DocumentMailListPart).CompareLists(dbParts, guiParts, partsToBeDeleted, partsToBeInserted, partsToBeUpdated)
 
 			If partsToBeDeleted.Count > 0 Then
 				For Each part In partsToBeDeleted
