@@ -84,6 +84,9 @@ Module Program
             Catch ex As HttpListenerException
                 Exit While
             End Try
+            ' Each answer closes its connection: Mono's listener drops a connection left idle for 15 seconds, and
+            ' a request the client sends on it just then is lost (the client keeps idle connections far longer).
+            context.Response.KeepAlive = False
             Try
                 Respond(context, handler)
             Catch ex As Exception
