@@ -566,7 +566,8 @@ Public Module OtherTabsTry
     Public Sub Run(explorer As Form)
         For Each button In {"JournalButtonItem", "EPButtonItem", "SigningButtonItem", "DigitalPostButtonItem"}
             PressItem(explorer, button)
-            Console.WriteLine(button & ": " & OnUi(explorer, Function() CType(CallMember(explorer, "GetCheckedTab"), DevComponents.DotNetBar.BaseItem).Name))
+            ' Its tab, once the press is handled (on a busy machine a while after the click).
+            Console.WriteLine(button & ": " & DocumentJobsTry.WaitForText(Function() OnUi(explorer, Function() If(CType(CallMember(explorer, "GetCheckedTab"), DevComponents.DotNetBar.BaseItem)?.Name, "")), button.Replace("ButtonItem", "RibbonTabItem")))
         Next
         Dim post = Member(explorer, "DigitalPostExplorer")
         Console.WriteLine("shipments: " & OnUi(explorer, Function() String.Join(", ", CType(Member(Member(post, "_Shipments"), "Items"), IEnumerable).Cast(Of DigitalPost.Shipment)().Select(Function(s) $"{s.MessageTitle} ({s.DocumentTitle})"))))
