@@ -62,13 +62,16 @@ Namespace Model.Providers.Database
             cmd.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
 
             cmd.CommandType = CommandType.StoredProcedure
-            conn.Open()
-            cmd.ExecuteNonQuery()
-            conn.Close()
-            ' The return value parameter is filled once ExecuteNonQuery has finished, so closing
-            ' the connection first does not lose it.
-            Part.PartId = cmd.Parameters("@ReturnId").Value
-            conn.Dispose()
+            Try
+                conn.Open()
+                cmd.ExecuteNonQuery()
+                conn.Close()
+                ' The return value parameter is filled once ExecuteNonQuery has finished, so closing
+                ' the connection first does not lose it.
+                Part.PartId = cmd.Parameters("@ReturnId").Value
+            Finally
+                conn.Dispose()
+            End Try
         Return nothing
         End Function
 
@@ -79,9 +82,12 @@ Namespace Model.Providers.Database
             cmd.Parameters.Add("@PartId", SqlDbType.Int).Value = partId
 
             cmd.CommandType = CommandType.StoredProcedure
-            conn.Open()
-            cmd.ExecuteNonQuery()
-            conn.Close()
+            Try
+                conn.Open()
+                cmd.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
         End Sub
 
         Public Overrides Function ReplaceResponsible(CasePickerId As Integer, DocumentPickerId As Integer, FoldersUpdate As Boolean, UserIdToChange As Integer, UserIdToChangeWith As Integer) As String
@@ -844,28 +850,23 @@ Namespace Model.Providers.Database
             'Create previous and current pickers dictionaries
             Dim prevDictionary As New Dictionary(Of String, Integer)
             For Each partItem In prevPartItemList
-                ' Parts with no picker name are grouped under the "@parts_parts" label. This
-                ' writes the label into the part objects themselves, so the items in both passed
-                ' lists keep it after this call.
-                If partItem.FieldName = "" Then
-                    partItem.FieldName = Fundamentals.Label.GetLabel("@parts_parts", Provider)
-                End If
-                If prevDictionary.ContainsKey(partItem.FieldName) Then
-                    prevDictionary(partItem.FieldName) += 1
+                ' Parts with no picker name are grouped under the "@parts_parts" label. The
+                ' label is used only as the grouping key; the part objects are not changed.
+                Dim pickerName = GetPickerName(partItem)
+                If prevDictionary.ContainsKey(pickerName) Then
+                    prevDictionary(pickerName) += 1
                 Else
-                    prevDictionary.Add(partItem.FieldName, 1)
+                    prevDictionary.Add(pickerName, 1)
                 End If
             Next
 
             Dim currDictionary As New Dictionary(Of String, Integer)
             For Each partItem In currPartItemList
-                If partItem.FieldName = "" Then
-                    partItem.FieldName = Fundamentals.Label.GetLabel("@parts_parts", Provider)
-                End If
-                If currDictionary.ContainsKey(partItem.FieldName) Then
-                    currDictionary(partItem.FieldName) += 1
+                Dim pickerName = GetPickerName(partItem)
+                If currDictionary.ContainsKey(pickerName) Then
+                    currDictionary(pickerName) += 1
                 Else
-                    currDictionary.Add(partItem.FieldName, 1)
+                    currDictionary.Add(pickerName, 1)
                 End If
             Next
 
@@ -900,21 +901,22 @@ Namespace Model.Providers.Database
                     'Check if a part in one dictionary is present in the other one with the same picker or label value
                     For Each partItemInPrevList In prevPartItemList
 
-                        If keyValueItem.Key = partItemInPrevList.FieldName Then
+                        If keyValueItem.Key = GetPickerName(partItemInPrevList) Then
                             Dim partFound As Boolean = False
                             For Each partItem In currPartItemList
-                                If partItem.FieldName = partItemInPrevList.FieldName AndAlso partItemInPrevList.PartTableId = partItem.PartTableId AndAlso partItemInPrevList.PartRecordId = partItem.PartRecordId Then
+                                If GetPickerName(partItem) = keyValueItem.Key AndAlso partItemInPrevList.PartTableId = partItem.PartTableId AndAlso partItemInPrevList.PartRecordId = partItem.PartRecordId Then
                                     partFound = True
                                     Exit For
                                 End If
                             Next
                             If Not partFound Then
-                                Dim previousParts = GetPartPickerItemsDisplayNamesAsString(prevPartItemList, partItemInPrevList.FieldName)
-                                Dim currentParts = GetPartPickerItemsDisplayNamesAsString(currPartItemList, partItemInPrevList.FieldName)
+                                Dim previousParts = GetPartPickerItemsDisplayNamesAsString(prevPartItemList, keyValueItem.Key)
+                                Dim currentParts = GetPartPickerItemsDisplayNamesAsString(currPartItemList, keyValueItem.Key)
                                 If data.Length > 0 Then
                                     data &= Chr(1)
                                 End If
                                 data &= Model.Log.LogEntry.GetLogEntryDataString(keyValueItem.Key, previousParts, currentParts)
+                                Exit For
                             End If
                         End If
 
@@ -935,13 +937,14 @@ Namespace Model.Providers.Database
             Return data
         End Function
         ''' <summary>
-        ''' Joins with ", " the DisplayName of every part whose FieldName equals stringForCompare
-        ''' exactly (case-sensitive), in list order. Returns "" when none match.
+        ''' Joins with ", " the DisplayName of every part whose picker name (FieldName, or the
+        ''' "@parts_parts" label when empty) equals stringForCompare exactly (case-sensitive), in
+        ''' list order. Returns "" when none match.
         ''' </summary>
         Private Function GetPartPickerItemsDisplayNamesAsString(ByVal partPickerItemList As Model.GartaNiaObjectList(Of Model.Part.Part), ByVal stringForCompare As String) As String
             Dim partNames As String = ""
             For Each partPickerItem In partPickerItemList
-                If partPickerItem.FieldName = stringForCompare Then
+                If GetPickerName(partPickerItem) = stringForCompare Then
                     If partNames.Length > 0 Then
                         partNames &= ", "
                     End If
@@ -949,6 +952,13 @@ Namespace Model.Providers.Database
                 End If
             Next
             Return partNames
+        End Function
+
+        Private Function GetPickerName(ByVal partItem As Model.Part.Part) As String
+            If partItem.FieldName = "" Then
+                Return Fundamentals.Label.GetLabel("@parts_parts", Provider)
+            End If
+            Return partItem.FieldName
         End Function
 #End Region
 
@@ -1110,8 +1120,8 @@ Namespace Model.Providers.Database
                     ' saved part is checked for deselection.
                     If Not skipPickesNotPresentInNewParts OrElse
                         newParts.Where(Function(o) o.FieldName.ToLower = currItem.FieldName.ToLower).Count <> 0 OrElse
-                        pickersToClear Is Nothing OrElse
-                        pickersToClear.Where(Function(pickerName) pickerName.ToLower = currItem.FieldName.ToLower).Count <> 0 Then
+                        (pickersToClear IsNot Nothing AndAlso
+                        pickersToClear.Where(Function(pickerName) pickerName.ToLower = currItem.FieldName.ToLower).Count <> 0) Then
 
                         ' Despite its name, remove becomes True when the part is still selected,
                         ' and only a part left False is deleted below.
@@ -1166,9 +1176,12 @@ Namespace Model.Providers.Database
             cmd.Parameters.Add("@DestinationTableId", SqlDbType.Int).Value = destinationTableId
 
             cmd.CommandType = CommandType.StoredProcedure
-            conn.Open()
-            cmd.ExecuteNonQuery()
-            conn.Close()
+            Try
+                conn.Open()
+                cmd.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
         End Sub
 
         Public Overrides Sub ResetAddressMergeProperties(partId As Integer)
@@ -1178,9 +1191,12 @@ Namespace Model.Providers.Database
             cmd.Parameters.Add("@PartId", SqlDbType.Int).Value = partId
 
             cmd.CommandType = CommandType.StoredProcedure
-            conn.Open()
-            cmd.ExecuteNonQuery()
-            conn.Close()
+            Try
+                conn.Open()
+                cmd.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
         End Sub
 
         ''' <summary>
