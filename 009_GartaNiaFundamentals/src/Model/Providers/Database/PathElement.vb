@@ -40,11 +40,13 @@ Namespace Model.Providers.Database
       Public Overloads Function GetPath(ByVal nodeType As NodeType, ByVal recordId As Integer, ByVal formatFileNames As Boolean) As GartaNiaObjectList(Of Model.PathElement)
          Dim objects As GartaNiaObjectList(Of Model.PathElement) = New GartaNiaObjectList(Of Model.PathElement)
          Dim dr As PathElementGetPath
+         Dim reader As SqlDataReader = Nothing
 
          Try
             ' The helper takes the record id first and the node type second, the reverse of this
             ' method's parameters.
-            dr = New PathElementGetPath(PathElementGetPath_DR(RecordId, nodeType))
+            reader = PathElementGetPath_DR(RecordId, nodeType)
+            dr = New PathElementGetPath(reader)
             Do While dr.Read()
                Dim ObjectData As Model.PathElement = New Model.PathElement(DatabaseProvider)
                FillProperties(ObjectData, dr, formatFileNames)
@@ -52,6 +54,7 @@ Namespace Model.Providers.Database
             Loop
          Finally
             If dr IsNot Nothing Then dr.Close()
+            If reader IsNot Nothing Then reader.Close()
          End Try
          Return objects
       End Function
@@ -102,10 +105,12 @@ Namespace Model.Providers.Database
          Dim objects As GartaNiaObjectList(Of Model.PathElement) = New GartaNiaObjectList(Of Model.PathElement)
 
          Dim dr As PathElementGetTreePath
+         Dim reader As SqlDataReader = Nothing
 
          Try
             ' Id resolves case-insensitively to the id parameter.
-            dr = New PathElementGetTreePath(PathElementGetTreePath_DR(Id, nodeType, treeType))
+            reader = PathElementGetTreePath_DR(Id, nodeType, treeType)
+            dr = New PathElementGetTreePath(reader)
             Do While dr.Read()
                Dim ObjectData As Model.PathElement = New Model.PathElement(DatabaseProvider)
                FillProperties(ObjectData, dr)
@@ -113,6 +118,7 @@ Namespace Model.Providers.Database
             Loop
          Finally
             If dr IsNot Nothing Then dr.Close()
+            If reader IsNot Nothing Then reader.Close()
          End Try
          Return objects
       End Function
@@ -138,7 +144,12 @@ Namespace Model.Providers.Database
          cmd.Parameters.Add("@UserId", SqlDbType.Int).Value = 0
          cmd.CommandType = CommandType.StoredProcedure
          conn.Open()
-         Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+         Try
+            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+         Catch
+            conn.Close()
+            Throw
+         End Try
       End Function
 
       Private Function PathElementGetTreePath_DR(ByVal id As Integer, ByVal nodeType As NodeType, ByVal treeType As TreeType) As SqlDataReader
@@ -149,7 +160,12 @@ Namespace Model.Providers.Database
          cmd.Parameters.Add("@treeType", SqlDbType.Int).Value = treeType
          cmd.CommandType = CommandType.StoredProcedure
          conn.Open()
-         Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+         Try
+            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+         Catch
+            conn.Close()
+            Throw
+         End Try
       End Function
 
 #Region "Private Class PathElementGetPath"
