@@ -77,7 +77,13 @@ Public Class EnvironmentStatistics
         Try
             ' The reader owns its connection through CommandBehavior.CloseConnection, so closing
             ' the reader in Finally also releases the connection.
-            dataReader = New EnvironmentStatisticsGetUnsended(GetUnsended_DR)
+            Dim dbReader As SqlClient.SqlDataReader = GetUnsended_DR()
+            Try
+                dataReader = New EnvironmentStatisticsGetUnsended(dbReader)
+            Catch
+                dbReader.Close()
+                Throw
+            End Try
             Do While (dataReader.Read())
                 Dim objectData As Model.PerfomanceTest.EnvironmentStatistics = New Model.PerfomanceTest.EnvironmentStatistics(DatabaseProvider)
                 If objectData IsNot Nothing Then
@@ -101,7 +107,12 @@ Public Class EnvironmentStatistics
         Dim connection As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
         Dim command As New SqlClient.SqlCommand("EnvironmentStatistics_GetUnsended", connection) With {.CommandType = CommandType.StoredProcedure}
         connection.Open()
-        Return command.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            connection.Close()
+            Throw
+        End Try
     End Function
 
     Private Overloads Sub FillProperties(objectData As Model.PerfomanceTest.EnvironmentStatistics, dr As EnvironmentStatisticsGetUnsended)
@@ -453,7 +464,12 @@ Public Class EnvironmentStatistics
         Dim connection As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
         Dim command As New SqlClient.SqlCommand("EnvironmentStatistics_LoadLastStatistics", connection) With {.CommandType = CommandType.StoredProcedure}
         connection.Open()
-        Return command.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            connection.Close()
+            Throw
+        End Try
     End Function
 
     ''' <summary>
