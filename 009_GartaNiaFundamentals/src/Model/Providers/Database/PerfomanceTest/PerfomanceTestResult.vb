@@ -107,7 +107,9 @@ Namespace Model.Providers.Database.PerfomanceTest
                     .Add("@Str", SqlDbType.NVarChar, 255).Value = "first second third fourth fifth sixth seventh eighth ninth tenth eleventh twelfth thirteenth fourteenth fifteenth sixteenth seventeenth eighteenth nineteenth twentieth twenty-first twenty-second twenty-third twenty-fourth twenty-fifth twenty-sixth twenty-"
                     .Add("@Int", SqlDbType.Int).Value = rnd
                     .Add("@Date", SqlDbType.DateTime).Value = NowDateTime
-                    .Add("@Xml", SqlDbType.Xml).Value = XmlDocument.ToString()
+                    ' The root element only: the document's declaration names utf-8, which the server
+                    ' refuses for XML sent as a string.
+                    .Add("@Xml", SqlDbType.Xml).Value = XmlDocument.DocumentElement.OuterXml
                     ' The three output parameters must match the procedure's signature by name and
                     ' type, or ExecuteNonQuery fails and the test is marked Failed.
                     .Add("@DurationMS", SqlDbType.Int).Direction = ParameterDirection.Output
@@ -347,8 +349,13 @@ Namespace Model.Providers.Database.PerfomanceTest
             Dim dnConnection As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
             Dim dnCommand As New SqlClient.SqlCommand("PerfomanceTestResult_ABGetTheMostContactListAndLetter", dnConnection)
             dnCommand.CommandType = CommandType.StoredProcedure
-            dnConnection.Open()
-            Return dnCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                dnConnection.Open()
+                Return dnCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                dnConnection.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -416,10 +423,13 @@ Namespace Model.Providers.Database.PerfomanceTest
             cmdGetContacts.Parameters.Add("@AB_view_type", SqlDbType.Int).Value = 0
             cmdGetContacts.CommandType = CommandType.StoredProcedure
 
-            gartaNiaConnection.Open()
+            Try
+                gartaNiaConnection.Open()
 
-            cmdGetContacts.ExecuteNonQuery()
-            gartaNiaConnection.Close()
+                cmdGetContacts.ExecuteNonQuery()
+            Finally
+                gartaNiaConnection.Close()
+            End Try
 
             totalContactsInList = System.Convert.ToInt32(cmdGetContacts.Parameters("@totalContactsInList").Value)
             totalContactsInLetter = System.Convert.ToInt32(cmdGetContacts.Parameters("@totalContactsInLetter").Value)
@@ -453,8 +463,13 @@ Namespace Model.Providers.Database.PerfomanceTest
             Dim dnConnection As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
             Dim dnCommand As New SqlClient.SqlCommand("PerfomanceTestResult_GetUnsended", dnConnection)
             dnCommand.CommandType = CommandType.StoredProcedure
-            dnConnection.Open()
-            Return dnCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                dnConnection.Open()
+                Return dnCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                dnConnection.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -547,8 +562,13 @@ Namespace Model.Providers.Database.PerfomanceTest
             Dim dnConnection As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
             Dim dnCommand As New SqlClient.SqlCommand("PerfomanceTestResult_GetStatistic", dnConnection)
             dnCommand.CommandType = CommandType.StoredProcedure
-            dnConnection.Open()
-            Return dnCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                dnConnection.Open()
+                Return dnCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                dnConnection.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
