@@ -335,7 +335,7 @@ Namespace Model.Providers.Database.PerfomanceTest
 
           End With
         Catch ex As Exception
-          ex.ToString()
+          Model.Log.LogException.LogFromService(DatabaseProvider, "Error in GetCurrentServerInfo" & vbCrLf & ex.ToString(), Model.Log.ExceptionType.BaseService)
         Finally
           ' The connection is closed before the database size is read, so only one connection of
           ' this method is open at a time.
