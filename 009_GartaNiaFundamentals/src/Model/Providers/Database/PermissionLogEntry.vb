@@ -128,7 +128,12 @@ Namespace Model.Providers.Database
       ' CloseConnection ties the connection's lifetime to the reader. Closing the wrapper in the
       ' callers' Finally block is the only thing that releases the connection, so callers must
       ' always close what this returns.
-      Return SQLCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return SQLCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        SQLConnection.Dispose()
+        Throw
+      End Try
     End Function
 
 
@@ -208,7 +213,12 @@ Namespace Model.Providers.Database
 
       SQLCommand.CommandType = CommandType.StoredProcedure
       SQLConnection.Open()
-      Return SQLCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return SQLCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        SQLConnection.Dispose()
+        Throw
+      End Try
     End Function
 
 #End Region
