@@ -211,15 +211,18 @@ Namespace Model.Providers.Database
         Public Overrides Function LoadPrimaryByContactId(recordId As Integer, tableId As TableId) As GartaNia.Fundamentals.Model.Users.Phone
             Dim objectData = New GartaNia.Fundamentals.Model.Users.Phone(DatabaseProvider)
             Dim dr As PrimaryByContactId = Nothing
+            Dim reader As SqlDataReader = Nothing
             Try
                 ' The reader method takes tableId first, the opposite order to this method's own
                 ' parameters.
-                dr = New PrimaryByContactId(LoadPrimaryByContactId_DR(tableId, recordId))
+                reader = LoadPrimaryByContactId_DR(tableId, recordId)
+                dr = New PrimaryByContactId(reader)
                 If dr.Read Then
                     FillProperties(objectData, dr)
                 End If
             Finally
                 If dr IsNot Nothing Then dr.Close()
+                If dr Is Nothing AndAlso reader IsNot Nothing Then reader.Close()
             End Try
             Return objectData
         End Function
@@ -244,7 +247,12 @@ Namespace Model.Providers.Database
             gartaNiaCommand.CommandType = CommandType.StoredProcedure
             gartaNiaConnection.Open()
 
-            Return gartaNiaCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return gartaNiaCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                gartaNiaConnection.Close()
+                Throw
+            End Try
         End Function
         ''' <summary>
         ''' The whole id list goes to the procedure as one string. How it is split is decided by the
@@ -254,8 +262,10 @@ Namespace Model.Providers.Database
                                           tableId As TableId) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Users.Phone)
             Dim list As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Users.Phone)
             Dim dr As GetByIdList = Nothing
+            Dim reader As SqlDataReader = Nothing
             Try
-                dr = New GetByIdList(GetByIdList_DR(userIdList, tableId))
+                reader = GetByIdList_DR(userIdList, tableId)
+                dr = New GetByIdList(reader)
                 Do While dr.Read
                     Dim ObjectData As New GartaNia.Fundamentals.Model.Users.Phone(DatabaseProvider)
                     FillProperties(ObjectData, dr)
@@ -263,6 +273,7 @@ Namespace Model.Providers.Database
                 Loop
             Finally
                 If dr IsNot Nothing Then dr.Close()
+                If dr Is Nothing AndAlso reader IsNot Nothing Then reader.Close()
             End Try
             Return list
         End Function
@@ -282,7 +293,12 @@ Namespace Model.Providers.Database
             gartaNiaCommand.Parameters.Add("@TableId", SqlDbType.Int).Value = tableId
             gartaNiaCommand.CommandType = CommandType.StoredProcedure
             gartaNiaConnection.Open()
-            Return gartaNiaCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return gartaNiaCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                gartaNiaConnection.Close()
+                Throw
+            End Try
         End Function
         ''' <summary>
         ''' Each field holds a column ordinal, not a value. That is why string and boolean columns
