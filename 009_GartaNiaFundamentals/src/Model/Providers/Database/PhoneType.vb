@@ -214,7 +214,12 @@ Namespace Model.Providers.Database
             ' CloseConnection hands the open connection to the reader, and the connection is not
             ' disposed here. The caller must close the returned reader, through its wrapper, or
             ' the connection stays open.
-            Return com.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return com.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                con.Close()
+                Throw
+            End Try
         End Function
         ''' <summary>
         ''' Wrapper over the PhoneType_SelectById result set. Its type selects the FillProperties
@@ -293,7 +298,12 @@ Namespace Model.Providers.Database
             Dim com As New SqlCommand("PhoneType_SelectAll", con)
             com.CommandType = CommandType.StoredProcedure
             con.Open()
-            Return com.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return com.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                con.Close()
+                Throw
+            End Try
         End Function
         ''' <summary>
         ''' This wrapper matches PhoneTypeLoadById column for column. It exists as its own type so
@@ -475,7 +485,12 @@ Namespace Model.Providers.Database
             End With
             com.CommandType = CommandType.StoredProcedure
             con.Open()
-            Return com.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return com.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                con.Close()
+                Throw
+            End Try
         End Function
         ''' <summary>
         ''' Wrapper over the PhoneType_LoadPhoneTypeByOutlookAlias result set. Its type selects an
@@ -575,7 +590,12 @@ Namespace Model.Providers.Database
             com.Parameters.Add("@TableId", SqlDbType.Int).Value = tableId
             com.CommandType = CommandType.StoredProcedure
             con.Open()
-            Return com.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return com.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                con.Close()
+                Throw
+            End Try
         End Function
         ''' <summary>
         ''' Wrapper over the PhoneType_LoadByTableId result set. Its type selects an overload that
