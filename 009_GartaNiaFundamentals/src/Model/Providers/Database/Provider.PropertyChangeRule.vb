@@ -128,10 +128,11 @@ Namespace Model.Providers.Database
             Dim propertyChangeRule As Model.PropertyChangeRule.PropertyChangeRule
             Try
                 dr = New PropertyChangeRule_LoadById(PropertyChangeRule_LoadById_DR(propertyChangeRuleId))
-                dr.Read()
-                propertyChangeRule = Model.PropertyChangeRule.PropertyChangeRule.Create(DatabaseProvider)
+                If dr.Read() Then
+                    propertyChangeRule = Model.PropertyChangeRule.PropertyChangeRule.Create(DatabaseProvider)
 
-                FillProperties(propertyChangeRule, dr)
+                    FillProperties(propertyChangeRule, dr)
+                End If
             Finally
                 If dr IsNot Nothing Then
                     dr.Close()
@@ -334,7 +335,7 @@ Namespace Model.Providers.Database
             Public ReadOnly Property PropertyChangeRuleId As Integer
                 Get
                     Dim ruleId As Integer
-                    ruleId = GartaNiaDB.GetInteger(ruleId)
+                    ruleId = GartaNiaDB.GetInteger(_PropertyChangeRuleId)
                     Return ruleId
                 End Get
             End Property
@@ -451,7 +452,7 @@ Namespace Model.Providers.Database
             Public ReadOnly Property PropertyChangeRuleId As Integer
                 Get
                     Dim ruleId As Integer
-                    ruleId = GartaNiaDB.GetInteger(ruleId)
+                    ruleId = GartaNiaDB.GetInteger(_PropertyChangeRuleId)
                     Return ruleId
                 End Get
             End Property
@@ -560,7 +561,7 @@ Namespace Model.Providers.Database
             Public ReadOnly Property PropertyChangeRuleId As Integer
                 Get
                     Dim ruleId As Integer
-                    ruleId = GartaNiaDB.GetInteger(ruleId)
+                    ruleId = GartaNiaDB.GetInteger(_PropertyChangeRuleId)
                     Return ruleId
                 End Get
             End Property
