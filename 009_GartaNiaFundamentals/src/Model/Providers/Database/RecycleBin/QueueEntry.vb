@@ -229,11 +229,15 @@ Namespace Model.Providers.Database.RecycleBin
 			sqlCommand.Parameters.Add("@UserId", SqlDbType.Int).Value = Me.DatabaseProvider.UserId
 			sqlCommand.CommandType = CommandType.StoredProcedure
 			sqlConnection.Open()
-			' CloseConnection closes the connection when the reader is disposed, so no separate
-			' Close is needed here.
-			Using sdr As SqlDataReader = sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
-				Return Not sdr.HasRows
-			End Using
+			' CloseConnection closes the connection when the reader is disposed; the Finally also
+			' closes it when the reader is never created.
+			Try
+				Using sdr As SqlDataReader = sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+					Return Not sdr.HasRows
+				End Using
+			Finally
+				sqlConnection.Close()
+			End Try
 		End Function
 
 
@@ -246,7 +250,12 @@ Namespace Model.Providers.Database.RecycleBin
 			sqlCommand.Parameters.Add("@Id", SqlDbType.Int).Value = id
 			sqlCommand.CommandType = CommandType.StoredProcedure
 			sqlConnection.Open()
-			Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				sqlConnection.Close()
+				Throw
+			End Try
 		End Function
 
 		''' <summary>
@@ -259,7 +268,12 @@ Namespace Model.Providers.Database.RecycleBin
 			sqlCommand.Parameters.Add("@Status", SqlDbType.TinyInt).Value = CInt(status)
 			sqlCommand.CommandType = CommandType.StoredProcedure
 			sqlConnection.Open()
-			Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				sqlConnection.Close()
+				Throw
+			End Try
 		End Function
 
 		Private Sub FillProperties(ByVal objectData As GartaNia.Fundamentals.Model.RecycleBin.QueueEntry, ByVal dr As QueueEntryLoadAll)
