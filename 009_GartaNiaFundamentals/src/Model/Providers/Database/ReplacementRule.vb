@@ -26,9 +26,11 @@ Namespace Model.Providers.Database
       Public Overrides Function LoadAll() As GartaNiaObjectList(Of Model.DtSearch.ReplacementRule)
          Dim result As New GartaNiaObjectList(Of Model.DtSearch.ReplacementRule)
          Dim dr As ReplacementRuleLoadAll
+         Dim reader As SqlClient.SqlDataReader = Nothing
 
          Try
-            dr = New ReplacementRuleLoadAll(ReplacementRuleLoadAll_DR())
+            reader = ReplacementRuleLoadAll_DR()
+            dr = New ReplacementRuleLoadAll(reader)
             While dr.Read
                Dim objectData As Model.DtSearch.ReplacementRule = Model.DtSearch.ReplacementRule.Create(DatabaseProvider)
                FillProperties(objectData, dr)
@@ -37,6 +39,8 @@ Namespace Model.Providers.Database
          Finally
             If dr IsNot Nothing Then
                dr.Close()
+            ElseIf reader IsNot Nothing Then
+               reader.Close()
             End If
          End Try
 
@@ -56,9 +60,14 @@ Namespace Model.Providers.Database
          Dim connection As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
          Dim cm As New SqlClient.SqlCommand("DtSearchReplacementRule_LoadAll", connection)
          cm.CommandType = CommandType.StoredProcedure
-         connection.Open()
+         Try
+            connection.Open()
 
-         Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+         Catch
+            connection.Dispose()
+            Throw
+         End Try
       End Function
 
       Private Class ReplacementRuleLoadAll
