@@ -37,9 +37,12 @@ Namespace Model.Providers.Database
             sqlCommand.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
 
             sqlCommand.CommandType = CommandType.StoredProcedure
-            sqlConnection.Open()
-            sqlCommand.ExecuteNonQuery()
-            sqlConnection.Close()
+            Try
+                sqlConnection.Open()
+                sqlCommand.ExecuteNonQuery()
+            Finally
+                sqlConnection.Close()
+            End Try
 
             ' A ReturnValue parameter is filled once ExecuteNonQuery completes, so reading it
             ' after Close still works. CBool turns any nonzero return code, such as 1 or -1, into
@@ -346,9 +349,12 @@ Namespace Model.Providers.Database
             sqlCommand.Parameters.Add("@ReportId", SqlDbType.Int).Value = reportId
 
             sqlCommand.CommandType = CommandType.StoredProcedure
-            sqlConnection.Open()
-            sqlCommand.ExecuteNonQuery()
-            sqlConnection.Close()
+            Try
+                sqlConnection.Open()
+                sqlCommand.ExecuteNonQuery()
+            Finally
+                sqlConnection.Close()
+            End Try
 
         End Sub
 
