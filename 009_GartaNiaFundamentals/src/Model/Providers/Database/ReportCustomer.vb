@@ -33,7 +33,7 @@ Namespace Model.Providers.Database
                         Try
                             ' The reader owns the open connection, so the Finally below must close
                             ' it on every path, including when FillProperties throws.
-                            dr = New ReportCustomerLoadByReportId(ReportCustomerLoadByReportId_DR())
+                            dr = New ReportCustomerLoadByReportId(ReportCustomerLoadByReportId_DR(reportId))
 
                             While dr.Read
                                 Dim objectData As New GartaNia.Fundamentals.Model.LicenseManager.Reporting.ReportCustomer(DatabaseProvider)
@@ -57,16 +57,22 @@ Namespace Model.Providers.Database
                         ObjectData.CustomerId = dr.CustomerId
                     End Sub
 
-                    Private Function ReportCustomerLoadByReportId_DR() As Microsoft.Data.SqlClient.SqlDataReader
+                    Private Function ReportCustomerLoadByReportId_DR(ByVal reportId As Integer) As Microsoft.Data.SqlClient.SqlDataReader
                         Dim sqlConnection As New Microsoft.Data.SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
                         Dim sqlCommand As New Microsoft.Data.SqlClient.SqlCommand("ReportCustomer_LoadByReportId", sqlConnection)
                         sqlCommand.CommandType = CommandType.StoredProcedure
+                        sqlCommand.Parameters.AddWithValue("@ReportId", reportId)
 
-                        sqlConnection.Open()
+                        Try
+                            sqlConnection.Open()
 
-                        ' CloseConnection ties the connection's life to the reader: closing the
-                        ' reader also closes the connection, which nothing else holds.
-                        Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                            ' CloseConnection ties the connection's life to the reader: closing the
+                            ' reader also closes the connection, which nothing else holds.
+                            Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                        Catch
+                            sqlConnection.Dispose()
+                            Throw
+                        End Try
                     End Function
 
                     Private Class ReportCustomerLoadByReportId
