@@ -72,7 +72,12 @@ Namespace Model.Providers.Database
       sqlConnection.Open()
 
       ' CloseConnection makes dr.Close in the caller release the connection as well.
-      Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        sqlConnection.Close()
+        Throw
+      End Try
     End Function
 
     Private Class ReportDownloadLog_LoadLog
