@@ -97,7 +97,12 @@ Namespace Model.Providers.Database
       sqlConnection.Open()
 
       ' CloseConnection lets the reader's Close in LoadByReportId also close this connection.
-      Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        sqlConnection.Close()
+        Throw
+      End Try
     End Function
 
     Private Class LoadByReportIdDR
