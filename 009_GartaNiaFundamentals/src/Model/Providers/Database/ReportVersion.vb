@@ -32,7 +32,7 @@ Namespace Model.Providers.Database
                         Try
                             ' The reader owns the open connection, so the Finally must close it on
                             ' every path, including a failure while filling a row.
-                            dr = New ReportVersionLoadByReportId(ReportVersionLoadByReportId_DR())
+                            dr = New ReportVersionLoadByReportId(ReportVersionLoadByReportId_DR(reportId))
 
                             While dr.Read
                                 Dim objectData As New GartaNia.Fundamentals.Model.LicenseManager.Reporting.ReportVersion(DatabaseProvider)
@@ -56,16 +56,22 @@ Namespace Model.Providers.Database
                         ObjectData.VersionId = dr.VersionId
                     End Sub
 
-                    Private Function ReportVersionLoadByReportId_DR() As Microsoft.Data.SqlClient.SqlDataReader
+                    Private Function ReportVersionLoadByReportId_DR(ByVal reportId As Integer) As Microsoft.Data.SqlClient.SqlDataReader
                         Dim sqlConnection As New Microsoft.Data.SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
                         Dim sqlCommand As New Microsoft.Data.SqlClient.SqlCommand("ReportVersion_LoadByReportId", sqlConnection)
                         sqlCommand.CommandType = CommandType.StoredProcedure
+                        sqlCommand.Parameters.AddWithValue("@ReportId", reportId)
 
-                        sqlConnection.Open()
+                        Try
+                            sqlConnection.Open()
 
-                        ' CloseConnection hands the connection to the reader. Closing the reader
-                        ' is the only thing that closes it.
-                        Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                            ' CloseConnection hands the connection to the reader. Once the reader
+                            ' exists, closing it is the only thing that closes it.
+                            Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+                        Catch
+                            sqlConnection.Dispose()
+                            Throw
+                        End Try
                     End Function
 
                     Private Class ReportVersionLoadByReportId
