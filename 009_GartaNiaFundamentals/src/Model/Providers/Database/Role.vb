@@ -160,9 +160,12 @@ Namespace Model.Providers.Database
             cmd.CommandType = CommandType.StoredProcedure
             cmd.Parameters.Add("@RoleId", SqlDbType.Int).Value = roleId
             cmd.Parameters.Add("@FunctionId", SqlDbType.Int).Value = functionId
-            conn.Open()
-            cmd.ExecuteNonQuery()
-            conn.Close()
+            Try
+                conn.Open()
+                cmd.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
         End Sub
 
         ''' <summary>
@@ -179,8 +182,6 @@ Namespace Model.Providers.Database
                 cmd.CommandType = CommandType.StoredProcedure
                 conn.Open()
                 cmd.ExecuteNonQuery()
-
-            Catch ex As Exception
 
             Finally
                 conn.Close()
@@ -1235,9 +1236,12 @@ Namespace Model.Providers.Database
             cmd.Parameters.Add("@name", SqlDbType.NVarChar, 50).Value = name
             cmd.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
             cmd.CommandType = CommandType.StoredProcedure
-            conn.Open()
-            cmd.ExecuteNonQuery()
-            conn.Close()
+            Try
+                conn.Open()
+                cmd.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
             ' ExecuteNonQuery has already filled the ReturnValue parameter, so reading it after
             ' the connection is closed is valid.
             Dim result As Boolean = CBool(cmd.Parameters("@ReturnId").Value)
@@ -1255,9 +1259,12 @@ Namespace Model.Providers.Database
             cmd.CommandType = CommandType.StoredProcedure
             cmd.Parameters.Add("@RoleId", SqlDbType.Int).Value = roleId
             cmd.Parameters.Add("@FunctionId", SqlDbType.Int).Value = functionId
-            conn.Open()
-            cmd.ExecuteNonQuery()
-            conn.Close()
+            Try
+                conn.Open()
+                cmd.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
         End Sub
 
         ''' <summary>
@@ -1270,9 +1277,12 @@ Namespace Model.Providers.Database
             cmd.CommandType = CommandType.StoredProcedure
             cmd.Parameters.Add("@RoleId", SqlDbType.Int).Value = roleId
             cmd.Parameters.Add("@FunctionId", SqlDbType.Int).Value = functionId
-            conn.Open()
-            cmd.ExecuteNonQuery()
-            conn.Close()
+            Try
+                conn.Open()
+                cmd.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
         End Sub
 
         ''' <summary>
@@ -1285,9 +1295,12 @@ Namespace Model.Providers.Database
             cmd.Parameters.Add("@roleId", SqlDbType.Int).Value = roleId
             cmd.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
             cmd.CommandType = CommandType.StoredProcedure
-            conn.Open()
-            cmd.ExecuteNonQuery()
-            conn.Close()
+            Try
+                conn.Open()
+                cmd.ExecuteNonQuery()
+            Finally
+                conn.Close()
+            End Try
             Dim result As Boolean = CBool(cmd.Parameters("@ReturnId").Value)
             conn.Dispose()
             Return result
