@@ -37,9 +37,12 @@ Namespace Model.Providers.Database
             ' ExecuteNonQuery.
             cm.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
             cm.CommandType = CommandType.StoredProcedure
-            cn.Open()
-            cm.ExecuteNonQuery()
-            cn.Close()
+            Try
+                cn.Open()
+                cm.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
             ' CBool turns any nonzero return into True and 0 into False. For example, 1 gives
             ' True.
             Dim res As Boolean = CBool(cm.Parameters("@ReturnId").Value)
@@ -292,7 +295,12 @@ Namespace Model.Providers.Database
             cn.Open()
             ' CloseConnection ties the connection's lifetime to the reader, so closing the reader
             ' also closes the connection.
-            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -469,7 +477,12 @@ Namespace Model.Providers.Database
             cm.Parameters.Add("@IsShortLoadMode", SqlDbType.Bit).Value = isShortLoadMode
             cm.CommandType = CommandType.StoredProcedure
             cn.Open()
-            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -584,7 +597,7 @@ Namespace Model.Providers.Database
             Try
                 dr = New Database.RuntimeMFRule.RuntimeMFRule_LoadById(RuntimeMFRule_LoadById_DR(runtimeMFRuleId))
                 ' Read is called once, so any rows after the first are ignored.
-                dr.Read()
+                If Not dr.Read() Then Return Nothing
                 objectData = Model.RuntimeMFRule.RuntimeMFRule.Create(DatabaseProvider)
                 FillProperties(objectData, dr)
             Finally
@@ -617,7 +630,12 @@ Namespace Model.Providers.Database
             cm.Parameters.Add("@RuntimeMFRuleId", SqlDbType.Int).Value = runtimeMFRuleId
             cm.CommandType = CommandType.StoredProcedure
             cn.Open()
-            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -763,7 +781,12 @@ Namespace Model.Providers.Database
             Dim cm As New SqlCommand("RuntimeMFRule_LoadEnabled", cn)
             cm.CommandType = CommandType.StoredProcedure
             cn.Open()
-            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -801,7 +824,8 @@ Namespace Model.Providers.Database
 
                 Return retval
             Catch ex As Exception
-                ' Every exception is swallowed here, so callers must treat 0 as failure.
+                ' Every exception is logged and swallowed here, so callers must treat 0 as failure.
+                GartaNia.Fundamentals.Model.Log.LogException.LogFromServer(DatabaseProvider, ex.ToString, True)
                 Return 0
             Finally
                 cn.Close()
