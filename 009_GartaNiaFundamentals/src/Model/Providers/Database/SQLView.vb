@@ -132,10 +132,13 @@ Public Class SQLView
 
         _Command.CommandType = CommandType.StoredProcedure
 
-        _Connection.Open()
-        _Command.ExecuteNonQuery()
-        _Connection.Close()
-        _Connection.Dispose()
+        Try
+            _Connection.Open()
+            _Command.ExecuteNonQuery()
+        Finally
+            _Connection.Close()
+            _Connection.Dispose()
+        End Try
 
         ' A ReturnValue parameter is only filled once the procedure has finished. Reading it after
         ' ExecuteNonQuery and Close still gives the procedure's RETURN value.
@@ -585,11 +588,16 @@ Public Class SQLView
 
         _Command.CommandType = CommandType.StoredProcedure
 
-        _Connection.Open()
-        ' CloseConnection ties the connection to the reader, so closing the reader also closes the
-        ' connection. The caller owns the reader and has to close it, as the Load methods do in
-        ' their Finally blocks.
-        Return _Command.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            _Connection.Open()
+            ' CloseConnection ties the connection to the reader, so closing the reader also closes the
+            ' connection. The caller owns the reader and has to close it, as the Load methods do in
+            ' their Finally blocks.
+            Return _Command.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            _Connection.Dispose()
+            Throw
+        End Try
     End Function
 
     Private Function SQLViewLoadAll_DR() As Microsoft.Data.SqlClient.SqlDataReader
@@ -631,14 +639,16 @@ Public Class SQLView
 
         command.CommandType = CommandType.StoredProcedure
 
-        connection.Open()
-        command.ExecuteNonQuery()
-        connection.Close()
+        Try
+            connection.Open()
+            command.ExecuteNonQuery()
+        Finally
+            connection.Close()
+            connection.Dispose()
+        End Try
         ' CBool maps the procedure's integer return value to a Boolean: zero becomes False and any
         ' other value becomes True.
         Dim returnValue As Boolean = CBool(command.Parameters("@ReturnId").Value)
-
-        connection.Dispose()
 
         Return returnValue
     End Function
