@@ -116,6 +116,7 @@ Namespace Model.Providers.Database
 
             command.Connection.Open()
 
+            Dim completed As Boolean = False
             Try
                 Dim sqlResultIdList = New List(Of Integer)
                 Dim recordString = String.Empty
@@ -278,6 +279,7 @@ Namespace Model.Providers.Database
                 ' Inserted after sorting so the timing entry stays at index 0, where the Finally
                 ' block expects it.
                 retVal.Insert(0, TimeResult)
+                completed = True
 
 
             Catch ex As Exception
@@ -292,32 +294,34 @@ Namespace Model.Providers.Database
                 ' Output parameters of a stored procedure are only filled in once its data reader
                 ' is closed, so the reader must be closed here before any of the values below are
                 ' read. Because of CloseConnection this call also closes the connection.
-                If (dir IsNot Nothing) Then dir.Close()
-                search.MoreResultsPresent = CBool(command.Parameters("@MoreResultsPresent").Value)
-                Dim engineTime As DateTime = CDate(command.Parameters("@EngineTime").Value)
-                ' The engine time arrives as a DateTime and is read as a duration of minutes,
-                ' seconds and milliseconds; hours and larger parts are dropped. For 00:01:02.345
-                ' this gives 345 + 2000 + 60000 = 62345 ms. On a successful run index 0 is the
-                ' timing entry, and the engine time is taken out of the measured round trip so
-                ' SQLServerTime holds only the remainder.
-                retVal(0).SearchEngineTime = engineTime.Millisecond + (engineTime.Second * 1000) + (engineTime.Minute * 60 * 1000)
-                retVal(0).SQLServerTime = retVal(0).SQLServerTime - retVal(0).SearchEngineTime
+                If (dir IsNot Nothing) Then dir.Close() Else connection.Close()
+                If completed Then
+                    search.MoreResultsPresent = CBool(command.Parameters("@MoreResultsPresent").Value)
+                    Dim engineTime As DateTime = CDate(command.Parameters("@EngineTime").Value)
+                    ' The engine time arrives as a DateTime and is read as a duration of minutes,
+                    ' seconds and milliseconds; hours and larger parts are dropped. For 00:01:02.345
+                    ' this gives 345 + 2000 + 60000 = 62345 ms. On a successful run index 0 is the
+                    ' timing entry, and the engine time is taken out of the measured round trip so
+                    ' SQLServerTime holds only the remainder.
+                    retVal(0).SearchEngineTime = engineTime.Millisecond + (engineTime.Second * 1000) + (engineTime.Minute * 60 * 1000)
+                    retVal(0).SQLServerTime = retVal(0).SQLServerTime - retVal(0).SearchEngineTime
 
-                ' A null page total leaves PageCount and TotalFound as the loop set them.
-                ' Otherwise every entry, the timing entry included, gets the same page count and
-                ' the sum of the four found counters, for example 12 documents + 3 files + 0 file
-                ' folders + 1 OU folder = 16.
-                If (Not TypeOf (command.Parameters("@TotalPages").Value) Is DBNull) Then
+                    ' A null page total leaves PageCount and TotalFound as the loop set them.
+                    ' Otherwise every entry, the timing entry included, gets the same page count and
+                    ' the sum of the four found counters, for example 12 documents + 3 files + 0 file
+                    ' folders + 1 OU folder = 16.
+                    If (Not TypeOf (command.Parameters("@TotalPages").Value) Is DBNull) Then
 
-                    search.PageCount = CInt(command.Parameters("@TotalPages").Value)
-                    Dim totalResults = CInt(command.Parameters("@DocumentsFound").Value) + CInt(command.Parameters("@FilesFound").Value) + CInt(command.Parameters("@FileFoldersFound").Value) + CInt(command.Parameters("@OuFoldersFound").Value)
-                    For Each searchResult In retVal
-                        searchResult.PageCount = search.PageCount
-                        Try
-                            searchResult.TotalFound = totalResults
-                        Catch ex As Exception
-                        End Try
-                    Next
+                        search.PageCount = CInt(command.Parameters("@TotalPages").Value)
+                        Dim totalResults = CInt(command.Parameters("@DocumentsFound").Value) + CInt(command.Parameters("@FilesFound").Value) + CInt(command.Parameters("@FileFoldersFound").Value) + CInt(command.Parameters("@OuFoldersFound").Value)
+                        For Each searchResult In retVal
+                            searchResult.PageCount = search.PageCount
+                            Try
+                                searchResult.TotalFound = totalResults
+                            Catch ex As Exception
+                            End Try
+                        Next
+                    End If
                 End If
             End Try
 
