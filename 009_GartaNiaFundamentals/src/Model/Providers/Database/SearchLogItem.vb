@@ -72,8 +72,13 @@ Namespace Model.Providers.Database
       cmd.Parameters.Add("@pageIndex", SqlDbType.Int).Value = searchQuery.PageIndex
       ' Stored procedure parameters bind by name, so their order above does not matter.
       cmd.CommandType = System.Data.CommandType.StoredProcedure
-      conn.Open()
-      Return cmd.ExecuteReader(System.Data.CommandBehavior.CloseConnection)
+      Try
+        conn.Open()
+        Return cmd.ExecuteReader(System.Data.CommandBehavior.CloseConnection)
+      Catch
+        conn.Dispose()
+        Throw
+      End Try
     End Function
 
 
