@@ -137,7 +137,12 @@ Namespace Model.Providers.Database
       cmd.CommandType = System.Data.CommandType.StoredProcedure
       ' The open connection now belongs to the returned reader and closes with it.
       conn.Open()
-      Return cmd.ExecuteReader(System.Data.CommandBehavior.CloseConnection)
+      Try
+        Return cmd.ExecuteReader(System.Data.CommandBehavior.CloseConnection)
+      Catch
+        conn.Close()
+        Throw
+      End Try
     End Function
     Private Function SearchPreferencesGetLastByUserId_DR(ByVal UserId As Integer, _
                                                          ByVal PrefsCount As Integer) As Microsoft.Data.SqlClient.SqlDataReader
@@ -148,7 +153,12 @@ Namespace Model.Providers.Database
       cmd.Parameters.Add("@PrefsCount", SqlDbType.Int).Value = PrefsCount
       cmd.CommandType = System.Data.CommandType.StoredProcedure
       conn.Open()
-      Return cmd.ExecuteReader(System.Data.CommandBehavior.CloseConnection)
+      Try
+        Return cmd.ExecuteReader(System.Data.CommandBehavior.CloseConnection)
+      Catch
+        conn.Close()
+        Throw
+      End Try
     End Function
     Private Function SearchPreferencesGetById_DR(ByVal Id As Integer) As Microsoft.Data.SqlClient.SqlDataReader
       Dim conn As New Microsoft.Data.SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
@@ -156,7 +166,12 @@ Namespace Model.Providers.Database
       cmd.Parameters.Add("@Id", SqlDbType.Int).Value = Id
       cmd.CommandType = System.Data.CommandType.StoredProcedure
       conn.Open()
-      Return cmd.ExecuteReader(System.Data.CommandBehavior.CloseConnection)
+      Try
+        Return cmd.ExecuteReader(System.Data.CommandBehavior.CloseConnection)
+      Catch
+        conn.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
