@@ -22,11 +22,13 @@ Namespace Model.Providers.Database
         Public Overrides Function LoadByUserId(ByVal userId As Integer) As GartaNia.Fundamentals.Model.ExternalPublish.SearchQuery
             Dim ObjectData As GartaNia.Fundamentals.Model.ExternalPublish.SearchQuery
             Dim dr As LoadByUserIdDR
+            Dim reader As SqlClient.SqlDataReader = Nothing
 
             Try
                 ' The reader owns the connection opened in LoadByUserId_DR. Closing the reader
                 ' also closes that connection because of CommandBehavior.CloseConnection.
-                dr = New LoadByUserIdDR(LoadByUserId_DR(userId))
+                reader = LoadByUserId_DR(userId)
+                dr = New LoadByUserIdDR(reader)
                 If dr.Read() Then
                     ObjectData = GartaNia.Fundamentals.Model.ExternalPublish.SearchQuery.Create(DatabaseProvider)
                     FillProperties(ObjectData, dr)
@@ -34,7 +36,11 @@ Namespace Model.Providers.Database
             Finally
                 ' dr is still Nothing if opening the reader threw. The check keeps that original
                 ' exception from being replaced by a NullReferenceException.
-                If Not dr Is Nothing Then dr.Close()
+                If Not dr Is Nothing Then
+                    dr.Close()
+                ElseIf Not reader Is Nothing Then
+                    reader.Close()
+                End If
             End Try
             Return ObjectData
         End Function
@@ -68,7 +74,12 @@ Namespace Model.Providers.Database
 
             dbCommand.CommandType = CommandType.StoredProcedure
             dbConnection.Open()
-            Return dbCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return dbCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                dbConnection.Close()
+                Throw
+            End Try
         End Function
         ''' <summary>
         ''' Typed view over the reader's current row. The properties are only valid after Read has
@@ -182,10 +193,13 @@ Namespace Model.Providers.Database
                 .Add("@LastPublishedByList", SqlDbType.NVarChar, 500).Value = searchQuery.LastPublishedByString
             End With
             dbCommand.CommandType = CommandType.StoredProcedure
-            dbConnection.Open()
-            dbCommand.ExecuteNonQuery()
-            dbConnection.Close()
-            dbConnection.Dispose()
+            Try
+                dbConnection.Open()
+                dbCommand.ExecuteNonQuery()
+            Finally
+                dbConnection.Close()
+                dbConnection.Dispose()
+            End Try
             Return 0
         End Function
     End Class
