@@ -36,9 +36,12 @@ Public Class SearchResultView
     command.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
     command.CommandType = CommandType.StoredProcedure
 
-    connection.Open()
-    command.ExecuteNonQuery()
-    connection.Close()
+    Try
+      connection.Open()
+      command.ExecuteNonQuery()
+    Finally
+      connection.Close()
+    End Try
 
     ' A ReturnValue parameter is filled once ExecuteNonQuery completes, so it can still be read
     ' after the connection is closed. The conversion to Boolean turns zero into False and any
