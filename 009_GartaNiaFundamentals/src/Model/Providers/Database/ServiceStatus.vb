@@ -104,7 +104,12 @@ Namespace  Model.Providers.Database
 
         cn.Open()
 
-        Return .ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+          Return .ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+          cn.Close()
+          Throw
+        End Try
       End With
     End Function
 
