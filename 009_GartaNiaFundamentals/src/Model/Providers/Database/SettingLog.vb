@@ -195,7 +195,12 @@ Namespace Model.Providers.Database
       ' CommandBehavior.CloseConnection ties the connection's lifetime to the reader. The caller's
       ' dr.Close() in Finally is therefore what releases the connection, so every caller must
       ' close the reader.
-      Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        cn.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
@@ -346,7 +351,12 @@ Namespace Model.Providers.Database
       cn.Open()
       ' Same contract as the single-setting query: closing the returned reader also closes the
       ' connection.
-      Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        cn.Close()
+        Throw
+      End Try
     End Function
 
   End Class
