@@ -30,8 +30,11 @@ Namespace Model.Providers.Database.Shortcut
             cmd.Parameters.Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.UserId
             cmd.CommandType = CommandType.StoredProcedure
             connection.Open()
-            cmd.ExecuteNonQuery()
-            connection.Close()
+            Try
+                cmd.ExecuteNonQuery()
+            Finally
+                connection.Close()
+            End Try
         End Sub
 
         Public Overrides Function Save(ShortCut As Model.Shortcut.Shortcut) As Integer
@@ -50,8 +53,11 @@ Namespace Model.Providers.Database.Shortcut
             cmd.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
             cmd.CommandType = CommandType.StoredProcedure
             connection.Open()
-            cmd.ExecuteNonQuery()
-            connection.Close()
+            Try
+                cmd.ExecuteNonQuery()
+            Finally
+                connection.Close()
+            End Try
             ' The procedure's RETURN status arrives through the ReturnValue parameter once
             ' execution finishes. It can be read after Close because the value lives on the
             ' command's parameter, not on the connection.
@@ -78,8 +84,11 @@ Namespace Model.Providers.Database.Shortcut
             cmd.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
             cmd.CommandType = CommandType.StoredProcedure
             connection.Open()
-            cmd.ExecuteNonQuery()
-            connection.Close()
+            Try
+                cmd.ExecuteNonQuery()
+            Finally
+                connection.Close()
+            End Try
             ' CBool turns a RETURN status of zero into False and any other value into True.
             Return CBool(cmd.Parameters("@ReturnId").Value)
         End Function
@@ -131,7 +140,12 @@ Namespace Model.Providers.Database.Shortcut
             ' The reader goes back to the caller while the connection is still open.
             ' CommandBehavior.CloseConnection ties the connection's lifetime to the reader, so it
             ' closes only when the reader is closed.
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                connection.Close()
+                Throw
+            End Try
         End Function
 
         Public Overrides Function LoadByNode(id As Integer, nodeType As Enums.NodeType, parentId As Integer) As Model.Shortcut.Shortcut
@@ -271,8 +285,11 @@ Namespace Model.Providers.Database.Shortcut
             End With
             cmd.CommandType = CommandType.StoredProcedure
             connection.Open()
-            cmd.ExecuteNonQuery()
-            connection.Close()
+            Try
+                cmd.ExecuteNonQuery()
+            Finally
+                connection.Close()
+            End Try
 
             ' This runs only after ShortCut_Move returned without error, so a failed move is never
             ' logged. The usage entry records the destination node, not the shortcut itself.
@@ -290,8 +307,11 @@ Namespace Model.Providers.Database.Shortcut
             cmd.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
             cmd.CommandType = CommandType.StoredProcedure
             connection.Open()
-            cmd.ExecuteNonQuery()
-            connection.Close()
+            Try
+                cmd.ExecuteNonQuery()
+            Finally
+                connection.Close()
+            End Try
             ' The procedure's RETURN status is the result of this method.
             Return CInt(cmd.Parameters("@ReturnId").Value)
         End Function
