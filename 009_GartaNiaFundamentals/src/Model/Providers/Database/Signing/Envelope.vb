@@ -212,11 +212,13 @@ Namespace Model.Providers.Database.Signing
     Public Overrides Function LoadById(ByVal internalEnvelopeId As Integer) As GartaNia.Fundamentals.Model.Signing.Envelope
       Dim objectData As GartaNia.Fundamentals.Model.Signing.Envelope
       Dim dr As EnvelopeLoadById
+      Dim rawReader As SqlClient.SqlDataReader
 
       Try
         ' The reader holds an open connection (CommandBehavior.CloseConnection), which is released
-        ' only when dr.Close runs in the Finally.
-        dr = New EnvelopeLoadById(EnvelopeLoadById_DR(internalEnvelopeId))
+        ' only when the reader is closed in the Finally.
+        rawReader = EnvelopeLoadById_DR(internalEnvelopeId)
+        dr = New EnvelopeLoadById(rawReader)
         If dr.Read Then
           objectData = GartaNia.Fundamentals.Model.Signing.Envelope.Create(DatabaseProvider)
           FillProperties(objectData, dr)
@@ -224,6 +226,8 @@ Namespace Model.Providers.Database.Signing
       Finally
         If dr IsNot Nothing Then
           dr.Close()
+        ElseIf rawReader IsNot Nothing Then
+          rawReader.Close()
         End If
       End Try
 
@@ -280,7 +284,12 @@ Namespace Model.Providers.Database.Signing
       Command.Parameters.Add("@InternalEnvelopeId", SqlDbType.Int).Value = internalEnvelopeId
       Command.CommandType = CommandType.StoredProcedure
       Connection.Open()
-      Return Command.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return Command.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        Connection.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
