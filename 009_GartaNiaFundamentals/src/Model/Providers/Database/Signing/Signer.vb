@@ -234,7 +234,12 @@ Namespace Model.Providers.Database.Signing
       sp.CommandType = CommandType.StoredProcedure
 
       db.Open()
-      Return sp.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return sp.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        db.Close()
+        Throw
+      End Try
 
     End Function
 
@@ -296,7 +301,12 @@ Namespace Model.Providers.Database.Signing
       sp.CommandType = CommandType.StoredProcedure
 
       db.Open()
-      Return sp.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return sp.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        db.Close()
+        Throw
+      End Try
 
     End Function
 
