@@ -151,7 +151,12 @@ Namespace Model.Providers.Database.Signing
 			' The connection opened here passes to the reader. CommandBehavior.CloseConnection
 			' makes the caller's dr.Close release it, so every caller must close the returned
 			' reader.
-			Return command.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return command.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				connection.Close()
+				Throw
+			End Try
 		End Function
 
 		Private Class SignerRoleLoadById
@@ -289,7 +294,12 @@ Namespace Model.Providers.Database.Signing
 			connection.Open()
 
 			' As in LoadById, dr.Close in LoadAll is what closes this connection.
-			Return command.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return command.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				connection.Close()
+				Throw
+			End Try
 		End Function
 
 		Private Class SignerRoleLoadAll
@@ -423,7 +433,12 @@ Namespace Model.Providers.Database.Signing
 			connection.Open()
 
 			' dr.Close in LoadByRoleType is what closes this connection.
-			Return command.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return command.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				connection.Close()
+				Throw
+			End Try
 		End Function
 
 		Private Class SignerRoleLoadByRoleType
