@@ -127,8 +127,14 @@ Namespace Model.Providers.Database.Signing
             cn.Open()
             ' The connection opened above has to stay open for the caller.
             ' CommandBehavior.CloseConnection ties it to the reader, so closing the reader closes
-            ' the connection. It must not be put in a Using block or closed here.
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            ' the connection. It must not be put in a Using block or closed here, except when the
+            ' reader could not be opened.
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
 
         Public Overrides Function LoadAll() As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Signing.SignerRoleType)
@@ -165,7 +171,12 @@ Namespace Model.Providers.Database.Signing
             cmd.CommandType = CommandType.StoredProcedure
 
             cn.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
 
         Public Overrides Function InUse(ByVal signerRoleTypeId As Integer) As Boolean
