@@ -62,9 +62,11 @@ Namespace Model.Providers.Database.Signing
 
             Dim list As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Signing.SigningMessage)
             Dim dr As SigningMessageLoadAll = Nothing
+            Dim reader As SqlDataReader = Nothing
 
             Try
-                dr = New SigningMessageLoadAll(SigningMessageLoadAll_DR())
+                reader = SigningMessageLoadAll_DR()
+                dr = New SigningMessageLoadAll(reader)
                 ' An empty result gives an empty list, never Nothing.
                 While dr.Read()
                     Dim message As GartaNia.Fundamentals.Model.Signing.SigningMessage = GartaNia.Fundamentals.Model.Signing.SigningMessage.Create(DatabaseProvider)
@@ -72,7 +74,11 @@ Namespace Model.Providers.Database.Signing
                     list.Add(message)
                 End While
             Finally
-                If dr IsNot Nothing Then dr.Close()
+                If dr IsNot Nothing Then
+                    dr.Close()
+                ElseIf reader IsNot Nothing Then
+                    reader.Close()
+                End If
             End Try
 
             Return list
@@ -98,9 +104,14 @@ Namespace Model.Providers.Database.Signing
 
             cn.Open()
             ' The connection stays open for the caller and is closed together with the reader,
-            ' because of CommandBehavior.CloseConnection. It must not be closed or put in a Using
-            ' block here.
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            ' because of CommandBehavior.CloseConnection. Once the reader is returned it must not
+            ' be closed or put in a Using block here.
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
 
         Public Overrides Function LoadById(ByVal id As Integer) As GartaNia.Fundamentals.Model.Signing.SigningMessage
@@ -116,8 +127,9 @@ Namespace Model.Providers.Database.Signing
                     FillProperties(message, dr)
                 End If
             Finally
-                ' This is the only place the connection from SigningMessageLoadById_DR is
-                ' released. dr is still Nothing when opening the reader failed.
+                ' This is where the connection from SigningMessageLoadById_DR is released once its
+                ' reader is returned; when opening the reader fails, SigningMessageLoadById_DR
+                ' closes the connection itself and dr is still Nothing.
                 If dr IsNot Nothing Then dr.Close()
             End Try
 
@@ -146,7 +158,12 @@ Namespace Model.Providers.Database.Signing
             cmd.CommandType = CommandType.StoredProcedure
 
             cn.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
 
 
