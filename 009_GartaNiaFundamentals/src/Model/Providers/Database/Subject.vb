@@ -40,8 +40,11 @@ Namespace Model.Providers.Database
       DBCommand.CommandType = CommandType.StoredProcedure
 
       DBConnection.Open()
-      DBCommand.ExecuteNonQuery()
-      DBConnection.Close()
+      Try
+        DBCommand.ExecuteNonQuery()
+      Finally
+        DBConnection.Close()
+      End Try
 
       ' The return value is filled in only after the command has run, so it is read after
       ' ExecuteNonQuery.
@@ -62,8 +65,11 @@ Namespace Model.Providers.Database
       DBCommand.CommandType = CommandType.StoredProcedure
 
       DBConnection.Open()
-      DBCommand.ExecuteNonQuery()
-      DBConnection.Close()
+      Try
+        DBCommand.ExecuteNonQuery()
+      Finally
+        DBConnection.Close()
+      End Try
 
       ' The procedure's return value is passed to the caller as the subject's id.
       Dim returnId As Integer = CInt(DBCommand.Parameters("@ReturnId").Value)
@@ -78,7 +84,13 @@ Namespace Model.Providers.Database
       ' dr stays Nothing if the reader cannot be opened or wrapped, so Finally must check it
       ' before closing.
       Try
-        dr = New SubjectLoad(SubjectLoadAll_DR(loadOnlyAllowed))
+        Dim reader As SqlDataReader = SubjectLoadAll_DR(loadOnlyAllowed)
+        Try
+          dr = New SubjectLoad(reader)
+        Catch
+          reader.Close()
+          Throw
+        End Try
         While dr.Read()
           Dim newSubject As New Model.Subject(DatabaseProvider)
           FillProperties(newSubject, dr)
@@ -110,7 +122,12 @@ Namespace Model.Providers.Database
 
       DBConnection.Open()
 
-      Return DBCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return DBCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        DBConnection.Dispose()
+        Throw
+      End Try
     End Function
 
     Public Overrides Function LoadById(subjectId As Integer) As Model.Subject
@@ -184,8 +201,11 @@ Namespace Model.Providers.Database
       DBCommand.CommandType = CommandType.StoredProcedure
 
       DBConnection.Open()
-      DBCommand.ExecuteNonQuery()
-      DBConnection.Close()
+      Try
+        DBCommand.ExecuteNonQuery()
+      Finally
+        DBConnection.Close()
+      End Try
     End Sub
 
     ''' <summary>
@@ -223,8 +243,11 @@ Namespace Model.Providers.Database
       DBCommand.CommandType = CommandType.StoredProcedure
 
       DBConnection.Open()
-      DBCommand.ExecuteNonQuery()
-      DBConnection.Close()
+      Try
+        DBCommand.ExecuteNonQuery()
+      Finally
+        DBConnection.Close()
+      End Try
     End Sub
 
     Public Overrides Function LoadSubjectListForObject(recordId As Integer, tableId As TableId) As GartaNiaObjectList(Of Model.Subject)
@@ -272,8 +295,11 @@ Namespace Model.Providers.Database
       DBCommand.CommandType = CommandType.StoredProcedure
 
       DBConnection.Open()
-      DBCommand.ExecuteNonQuery()
-      DBConnection.Close()
+      Try
+        DBCommand.ExecuteNonQuery()
+      Finally
+        DBConnection.Close()
+      End Try
 
       ' Nonzero means the subject is in use.
       Dim returnId As Boolean = CBool(DBCommand.Parameters("@ReturnId").Value)
