@@ -290,7 +290,12 @@ Namespace Model.Providers.Database
       ' CommandBehavior.CloseConnection hands the connection's lifetime to the reader. Closing the
       ' reader closes cn, so the caller must close the reader, as the Load methods do in their
       ' Finally blocks.
-      Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        cn.Close()
+        Throw
+      End Try
     End Function
 
     Private Function SubscriptionLoadByOwnerId_DR(ByVal ownerId As Integer) As SqlDataReader
@@ -592,8 +597,11 @@ Namespace Model.Providers.Database
       cm.CommandType = CommandType.StoredProcedure
 
       cn.Open()
-      cm.ExecuteNonQuery()
-      cn.Close()
+      Try
+        cm.ExecuteNonQuery()
+      Finally
+        cn.Close()
+      End Try
     End Sub
 
     ''' <summary>
@@ -775,7 +783,7 @@ Namespace Model.Providers.Database
         If Not String.IsNullOrEmpty(row) Then
           ' Save object
           subscription.RecordId = CType(row, Int32)
-          anyError = Save(subscription) < 0
+          anyError = anyError Or Save(subscription) < 0
         End If
       Next
 
