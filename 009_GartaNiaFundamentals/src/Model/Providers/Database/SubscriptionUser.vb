@@ -135,10 +135,15 @@ Namespace Model.Providers.Database
             Dim cmd As New SqlCommand("SubscriptionUser_LoadBySubscriptionId", conn) With {.CommandType = CommandType.StoredProcedure}
             cmd.Parameters.Add("@subscriptionId", SqlDbType.Int).Value = subscriptionId
             conn.Open()
-            ' CloseConnection ties the connection's lifetime to the reader, so the connection is
-            ' released only when the reader is closed. The caller owns the reader and must close
-            ' it.
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            ' CloseConnection ties the connection's lifetime to the reader, so once a reader is
+            ' returned the connection is released only when the reader is closed. The caller owns
+            ' the reader and must close it.
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
         End Function
 
         Public Overrides Function NeedSendLog(subscriptionUserId As Integer) As Boolean
