@@ -86,9 +86,12 @@ Namespace Model.Providers.Database
             Dim DBCommand As New SqlCommand("Survey_Delete", DBConnection)
             DBCommand.Parameters.Add("@SurveyId", SqlDbType.Int).Value = SurveyId
             DBCommand.CommandType = CommandType.StoredProcedure
-            DBConnection.Open()
-            DBCommand.ExecuteNonQuery()
-            DBConnection.Close()
+            Try
+                DBConnection.Open()
+                DBCommand.ExecuteNonQuery()
+            Finally
+                DBConnection.Close()
+            End Try
         End Sub
 
         Public Overrides Function Save(Survey As GartaNia.Fundamentals.Model.LicenseManager.Survey) As Integer
