@@ -285,7 +285,12 @@ Namespace Model.Providers.Database
             cmd.CommandType = CommandType.StoredProcedure
 
             sqlConnection.Open()
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                sqlConnection.Close()
+                Throw
+            End Try
 
         End Function
 
