@@ -25,13 +25,14 @@ Namespace Model.Providers.Database
         ''' Deletes by id without any in-use check, unlike FormFolder.Delete.
         ''' </summary>
         Public Overrides Sub Delete(id As Integer)
-            Dim DB As New SqlConnection(DatabaseProvider.ConnectionString)
-            Dim SQLCmd As New SqlCommand("SystemEvent_Delete", DB)
-            SQLCmd.Parameters.Add("@SystemEventId", SqlDbType.Int).Value = id
-            SQLCmd.CommandType = CommandType.StoredProcedure
-            DB.Open()
-            SQLCmd.ExecuteNonQuery()
-            DB.Close()
+            Using DB As New SqlConnection(DatabaseProvider.ConnectionString)
+                Dim SQLCmd As New SqlCommand("SystemEvent_Delete", DB)
+                SQLCmd.Parameters.Add("@SystemEventId", SqlDbType.Int).Value = id
+                SQLCmd.CommandType = CommandType.StoredProcedure
+                DB.Open()
+                SQLCmd.ExecuteNonQuery()
+                DB.Close()
+            End Using
         End Sub
 
         ''' <summary>
@@ -39,27 +40,28 @@ Namespace Model.Providers.Database
         ''' it. This lets a new event carry its assigned id afterwards.
         ''' </summary>
         Public Overrides Function Save(systemEvent As GartaNia.Fundamentals.Model.Workflow.SystemEvent) As Integer
-            Dim DB As New SqlConnection(DatabaseProvider.ConnectionString)
-            Dim SQLCmd As New SqlCommand("SystemEvent_Save", DB)
+            Using DB As New SqlConnection(DatabaseProvider.ConnectionString)
+                Dim SQLCmd As New SqlCommand("SystemEvent_Save", DB)
 
-            With SQLCmd.Parameters
-                .Add("@SystemEventId", SqlDbType.Int).Value = systemEvent.SystemEventId
-                .Add("@SystemName", SqlDbType.NVarChar, 100).Value = systemEvent.SystemName
-                ' No size is given here, so the parameter length follows the value being sent.
-                .Add("@Description", SqlDbType.NVarChar).Value = systemEvent.Description
-                .Add("@TableId", SqlDbType.Int).Value = systemEvent.TableId
-                ' The stored procedure's RETURN value is read as the event id.
-                .Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
-            End With
+                With SQLCmd.Parameters
+                    .Add("@SystemEventId", SqlDbType.Int).Value = systemEvent.SystemEventId
+                    .Add("@SystemName", SqlDbType.NVarChar, 100).Value = systemEvent.SystemName
+                    ' No size is given here, so the parameter length follows the value being sent.
+                    .Add("@Description", SqlDbType.NVarChar).Value = systemEvent.Description
+                    .Add("@TableId", SqlDbType.Int).Value = systemEvent.TableId
+                    ' The stored procedure's RETURN value is read as the event id.
+                    .Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
+                End With
 
-            SQLCmd.CommandType = CommandType.StoredProcedure
-            DB.Open()
-            SQLCmd.ExecuteNonQuery()
-            DB.Close()
+                SQLCmd.CommandType = CommandType.StoredProcedure
+                DB.Open()
+                SQLCmd.ExecuteNonQuery()
+                DB.Close()
 
-            systemEvent.SystemEventId = CInt(SQLCmd.Parameters("@ReturnId").Value)
-            DB.Dispose()
-            Return systemEvent.SystemEventId
+                systemEvent.SystemEventId = CInt(SQLCmd.Parameters("@ReturnId").Value)
+                DB.Dispose()
+                Return systemEvent.SystemEventId
+            End Using
         End Function
 
 #Region " LoadAll "
