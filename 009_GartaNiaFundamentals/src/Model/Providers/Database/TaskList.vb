@@ -110,13 +110,16 @@ Namespace Model.Providers.Database
             Comm.Parameters.Add("@Name", Data.SqlDbType.NVarChar, 255).Value = name
             Comm.Parameters.Add("@ReturnId", Data.SqlDbType.Int).Direction = Data.ParameterDirection.ReturnValue
             Comm.CommandType = Data.CommandType.StoredProcedure
-            Conn.Open()
-            Comm.ExecuteNonQuery()
-            Conn.Close()
+            Try
+                Conn.Open()
+                Comm.ExecuteNonQuery()
+            Finally
+                Conn.Close()
+                Conn.Dispose()
+            End Try
             ' The return value stays on the parameter after the connection is closed, so reading
             ' it here works.
             CheckName = Comm.Parameters("@ReturnId").Value
-            Conn.Dispose()
         End Function
 
         ''' <summary>
