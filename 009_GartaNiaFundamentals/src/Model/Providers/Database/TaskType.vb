@@ -134,10 +134,13 @@ Namespace Model.Providers.Database
 			cm.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
 
 			cm.CommandType = CommandType.StoredProcedure
-			cn.Open()
+			Try
+				cn.Open()
 
-			cm.ExecuteNonQuery()
-			cn.Close()
+				cm.ExecuteNonQuery()
+			Finally
+				cn.Close()
+			End Try
 
 			' Parameter values stay readable after the connection is closed.
 			Dim result As Boolean = CBool(cm.Parameters("@ReturnId").Value)
