@@ -238,9 +238,12 @@ Namespace Model.Providers.Database.Taxonomy
       cm.Parameters.Add("@JournalItemId", SqlDbType.Int).Value = item.Id
 
       cm.CommandType = CommandType.StoredProcedure
-      cn.Open()
-      cm.ExecuteNonQuery()
-      cn.Close()
+      Try
+        cn.Open()
+        cm.ExecuteNonQuery()
+      Finally
+        cn.Close()
+      End Try
 
     End Sub
 
@@ -804,7 +807,12 @@ Namespace Model.Providers.Database.Taxonomy
 
       cm.CommandType = CommandType.StoredProcedure
       cn.Open()
-      Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        cn.Close()
+        Throw
+      End Try
     End Function
 
     Private Function SelectAll_DR() As SqlDataReader
@@ -904,9 +912,12 @@ Namespace Model.Providers.Database.Taxonomy
 
       cm.Parameters.Add("@Id", SqlDbType.Int).Value = id
       cm.CommandType = CommandType.StoredProcedure
-      cn.Open()
-      cm.ExecuteNonQuery()
-      cn.Close()
+      Try
+        cn.Open()
+        cm.ExecuteNonQuery()
+      Finally
+        cn.Close()
+      End Try
 
     End Sub
 
@@ -927,9 +938,12 @@ Namespace Model.Providers.Database.Taxonomy
       cm.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
       cm.CommandType = CommandType.StoredProcedure
 
-      cn.Open()
-      cm.ExecuteNonQuery()
-      cn.Close()
+      Try
+        cn.Open()
+        cm.ExecuteNonQuery()
+      Finally
+        cn.Close()
+      End Try
       CheckName = cm.Parameters("@ReturnId").Value
       cn.Dispose()
 
@@ -948,9 +962,12 @@ Namespace Model.Providers.Database.Taxonomy
       cm.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
       cm.CommandType = CommandType.StoredProcedure
 
-      cn.Open()
-      cm.ExecuteNonQuery()
-      cn.Close()
+      Try
+        cn.Open()
+        cm.ExecuteNonQuery()
+      Finally
+        cn.Close()
+      End Try
       DeleteDependence = cm.Parameters("@ReturnId").Value
       cn.Dispose()
 
@@ -968,9 +985,12 @@ Namespace Model.Providers.Database.Taxonomy
       cm.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
       cm.CommandType = CommandType.StoredProcedure
 
-      cn.Open()
-      cm.ExecuteNonQuery()
-      cn.Close()
+      Try
+        cn.Open()
+        cm.ExecuteNonQuery()
+      Finally
+        cn.Close()
+      End Try
       CheckDependence = cm.Parameters("@ReturnId").Value
       cn.Dispose()
     End Function
