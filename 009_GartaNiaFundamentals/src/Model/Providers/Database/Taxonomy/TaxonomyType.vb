@@ -39,9 +39,12 @@ Namespace Model.Providers.Database.Taxonomy
 
             ' open connection and execute the store procedure
             sqlConnection.Open()
-            sqlCommand.ExecuteNonQuery()
-            ' close the connection
-            sqlConnection.Close()
+            Try
+                sqlCommand.ExecuteNonQuery()
+            Finally
+                ' close the connection
+                sqlConnection.Close()
+            End Try
 
         End Sub
         ''' <summary>
@@ -311,7 +314,12 @@ Namespace Model.Providers.Database.Taxonomy
 
             sqlCommand.CommandType = CommandType.StoredProcedure
             sqlConnection.Open()
-            Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                sqlConnection.Close()
+                Throw
+            End Try
 
         End Function
 
