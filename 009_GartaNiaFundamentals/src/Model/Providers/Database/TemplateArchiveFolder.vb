@@ -58,10 +58,15 @@ Public Class TemplateArchiveFolder
     ' The counts are scoped to DatabaseProvider.UserId.
     cm.Parameters.Add("@UserId", SqlDbType.NVarChar, 30).Value = DatabaseProvider.UserId
     cm.CommandType = CommandType.StoredProcedure
-    cn.Open()
-    ' With CloseConnection, closing the reader also closes cn. The caller must close dr, or the
-    ' connection stays open.
-    Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+    Try
+      cn.Open()
+      ' With CloseConnection, closing the reader also closes cn. The caller must close dr, or the
+      ' connection stays open.
+      Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+    Catch
+      cn.Dispose()
+      Throw
+    End Try
   End Function
 
   Private Class TemplateArchiveFolder_LoadFolders
