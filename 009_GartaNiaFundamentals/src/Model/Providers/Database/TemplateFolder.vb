@@ -46,10 +46,13 @@ Namespace Model.Providers.Database
             sqlCommand.CommandType = CommandType.StoredProcedure
 
             ' open connection and execute the store procedure
-            sqlConnection.Open()
-            sqlCommand.ExecuteNonQuery()
-            'close the connection
-            sqlConnection.Close()
+            Try
+                sqlConnection.Open()
+                sqlCommand.ExecuteNonQuery()
+            Finally
+                'close the connection
+                sqlConnection.Close()
+            End Try
 
         End Sub
         ''' <summary>
@@ -73,12 +76,14 @@ Namespace Model.Providers.Database
 
             sqlCommand.CommandType = CommandType.StoredProcedure
 
-            sqlConnection.Open()
+            Try
+                sqlConnection.Open()
 
-            ' execute sp
-            sqlCommand.ExecuteNonQuery()
-
-            sqlConnection.Close()
+                ' execute sp
+                sqlCommand.ExecuteNonQuery()
+            Finally
+                sqlConnection.Close()
+            End Try
 
         End Sub
 
@@ -198,18 +203,21 @@ Namespace Model.Providers.Database
 
             sqlCommand.CommandType = CommandType.StoredProcedure
 
-            sqlConnection.Open()
+            Dim result As Boolean
+            Try
+                sqlConnection.Open()
 
-            sqlCommand.ExecuteNonQuery()
+                sqlCommand.ExecuteNonQuery()
 
-            ' The return value is still available after Close, because it was filled in by
-            ' ExecuteNonQuery.
-            sqlConnection.Close()
+                ' The return value is still available after Close, because it was filled in by
+                ' ExecuteNonQuery.
+                sqlConnection.Close()
 
-            ' return true if the record exists, false if not
-            Dim result As Boolean = sqlCommand.Parameters("@ReturnId").Value
-
-            sqlConnection.Dispose()
+                ' return true if the record exists, false if not
+                result = sqlCommand.Parameters("@ReturnId").Value
+            Finally
+                sqlConnection.Dispose()
+            End Try
 
             Return result
 
