@@ -90,9 +90,12 @@ Namespace Model.Providers.Database
 			cmd.Parameters.Add("@TemporaryLicenseId", SqlDbType.Int).Value = temporaryLicenseId
 
 			cmd.CommandType = CommandType.StoredProcedure
-			conn.Open()
-			cmd.ExecuteNonQuery()
-			conn.Close()
+			Try
+				conn.Open()
+				cmd.ExecuteNonQuery()
+			Finally
+				conn.Close()
+			End Try
 		End Sub
 
 #End Region
