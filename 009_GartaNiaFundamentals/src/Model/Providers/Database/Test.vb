@@ -146,14 +146,20 @@ Namespace Model.Providers.Database
             End Property
         End Class
         ''' <summary>
-        ''' The connection closes only when the returned reader is closed, through CloseConnection.
+        ''' Once the reader is returned, the connection closes only when the reader is closed,
+        ''' through CloseConnection.
         ''' </summary>
         Private Function TestLoadAll_DR() As Microsoft.Data.SqlClient.SqlDataReader
             Dim sqlConnection As New Microsoft.Data.SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
             Dim sqlCommand As New Microsoft.Data.SqlClient.SqlCommand("AddressType_SelectAll", sqlConnection)
             sqlCommand.CommandType = CommandType.StoredProcedure
             sqlConnection.Open()
-            Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                sqlConnection.Close()
+                Throw
+            End Try
         End Function
         ''' <summary>
         ''' The connection is closed both by the reader, through CloseConnection, and by the outer
