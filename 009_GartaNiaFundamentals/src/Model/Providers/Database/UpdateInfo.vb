@@ -53,7 +53,12 @@ Namespace Model.Providers.Database
 			cmd.Parameters.Add("@CustomerName", SqlDbType.NVarChar, 255).Value = customerName
 			cmd.CommandType = CommandType.StoredProcedure
 			conn.Open()
-			Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				conn.Dispose()
+				Throw
+			End Try
 		End Function
 
 #End Region
