@@ -120,7 +120,13 @@ Namespace Model.Providers.Database
       Dim objCommand As New SqlCommand("UpgradeTimeSlot_LoadAll", objConnection)
       objCommand.CommandType = CommandType.StoredProcedure
       objConnection.Open()
-      Dim dr As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Dim dr As SqlDataReader = Nothing
+      Try
+        dr = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        objConnection.Close()
+        Throw
+      End Try
 
       Return dr
     End Function
@@ -177,7 +183,13 @@ Namespace Model.Providers.Database
       objCommand.Parameters.Add("@DaysSinceNow", SqlDbType.Int).Value = daysSinceNow
       objCommand.CommandType = CommandType.StoredProcedure
       objConnection.Open()
-      Dim dr As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Dim dr As SqlDataReader = Nothing
+      Try
+        dr = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        objConnection.Close()
+        Throw
+      End Try
 
       Return dr
     End Function
@@ -187,9 +199,12 @@ Namespace Model.Providers.Database
       Dim objCommand As New SqlCommand("UpgradeTimeSlot_Delete", objConnection)
       objCommand.Parameters.Add("@UpgradeTimeSlotId", SqlDbType.Int).Value = upgradeTimeSlotId
       objCommand.CommandType = CommandType.StoredProcedure
-      objConnection.Open()
-      objCommand.ExecuteNonQuery()
-      objConnection.Close()
+      Try
+        objConnection.Open()
+        objCommand.ExecuteNonQuery()
+      Finally
+        objConnection.Close()
+      End Try
     End Sub
 
     ''' <summary>
@@ -240,7 +255,13 @@ Namespace Model.Providers.Database
       objCommand.Parameters.Add("@DaysOffset", SqlDbType.Int).Value = daysOffset
       objCommand.CommandType = CommandType.StoredProcedure
       objConnection.Open()
-      Dim dr As SqlDataReader = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Dim dr As SqlDataReader = Nothing
+      Try
+        dr = objCommand.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        objConnection.Close()
+        Throw
+      End Try
 
       Return dr
     End Function
