@@ -269,7 +269,12 @@ Partial Public Class User
         cm.Parameters.Add("@GroupId", SqlDbType.Int).Value = groupId
         cm.CommandType = CommandType.StoredProcedure
         cn.Open()
-        Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            cn.Close()
+            Throw
+        End Try
     End Function
 
     Public Overrides Function SearchLike(stringToSearch As String, recordIdString As String, Optional userGroupId As Integer = 0, Optional groupSearchType As GroupSearchType = GroupSearchType.SearchInGroup, Optional loadEmailAddresses As Boolean = False, Optional loadPhones As Boolean = False, Optional loadAddresses As Boolean = False, Optional userTypeFilter As UserTypeFilter = UserTypeFilter.All, Optional userStatusFilter As UserStatusFilter = UserStatusFilter.All, Optional searchHidden As Boolean = False, Optional skipFuzzinessSearch As Boolean = False) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Users.User)
@@ -510,7 +515,12 @@ Partial Public Class User
         cm.CommandType = CommandType.StoredProcedure
 
         cn.Open()
-        Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            cn.Close()
+            Throw
+        End Try
     End Function
 
 #End Region
@@ -528,10 +538,14 @@ Partial Public Class User
         cm.Parameters.Add("@CurrentUserId", SqlDbType.Int).Value = Provider.CurrentUser.UserId
         cm.Parameters.Add("@UserId", SqlDbType.Int).Value = userId
         cm.CommandType = CommandType.StoredProcedure
-        cn.Open()
-        ' The reader is opened only to execute the procedure, and it is closed at once to release
-        ' the connection. No rows are read.
-        cm.ExecuteReader(CommandBehavior.CloseConnection).Close()
+        Try
+            cn.Open()
+            ' The reader is opened only to execute the procedure, and it is closed at once to release
+            ' the connection. No rows are read.
+            cm.ExecuteReader(CommandBehavior.CloseConnection).Close()
+        Finally
+            cn.Close()
+        End Try
     End Sub
 
     Public Overrides Function LoadRecentUsedUsers(Optional loadExternalUsers As Boolean = True) As GartaNiaObjectList(Of Fundamentals.Model.Users.User)
@@ -583,8 +597,12 @@ Partial Public Class User
         cm.Parameters.Add("@UserId", SqlDbType.Int).Value = Provider.CurrentUser.UserId
         cm.Parameters.Add("@SigningType", SqlDbType.Int).Value = signingType
         cm.CommandType = CommandType.StoredProcedure
-        cn.Open()
-        cm.ExecuteReader(CommandBehavior.CloseConnection).Close()
+        Try
+            cn.Open()
+            cm.ExecuteReader(CommandBehavior.CloseConnection).Close()
+        Finally
+            cn.Close()
+        End Try
     End Sub
 
 #End Region
