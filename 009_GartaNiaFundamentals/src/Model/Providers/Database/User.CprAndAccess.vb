@@ -215,9 +215,12 @@ Partial Public Class User
         command.Parameters.Add("@Cpr", SqlDbType.NVarChar, 50).Value = cpr
         command.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
         command.CommandType = CommandType.StoredProcedure
-        connection.Open()
-        command.ExecuteNonQuery()
-        connection.Close()
+        Try
+            connection.Open()
+            command.ExecuteNonQuery()
+        Finally
+            connection.Close()
+        End Try
         ' The return code is still readable here even though the connection was already closed.
         Dim returnId As Boolean = CBool(command.Parameters("@ReturnId").Value)
         connection.Dispose()
@@ -236,9 +239,12 @@ Partial Public Class User
         command.Parameters.Add("@CurrentConnectionCount", SqlDbType.Int).Direction = ParameterDirection.Output
         command.CommandType = CommandType.StoredProcedure
         Dim ret As Integer
-        connection.Open()
-        command.ExecuteNonQuery()
-        connection.Close()
+        Try
+            connection.Open()
+            command.ExecuteNonQuery()
+        Finally
+            connection.Close()
+        End Try
         ' Output parameters keep their values on the command after the connection is closed.
         Dim result As Object = command.Parameters("@CurrentConnectionCount").Value
         ' DBNull.Value is what SqlClient puts in the parameter when the procedure sets NULL. Both
@@ -261,9 +267,12 @@ Partial Public Class User
         command.Parameters.Add("@GartaniaUserId", SqlDbType.Int).Value = gartaniaUserId
         command.Parameters.Add("@MaconomyUserId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
         command.CommandType = CommandType.StoredProcedure
-        connection.Open()
-        command.ExecuteNonQuery()
-        connection.Close()
+        Try
+            connection.Open()
+            command.ExecuteNonQuery()
+        Finally
+            connection.Close()
+        End Try
         Return CInt(command.Parameters("@MaconomyUserId").Value)
     End Function
 
