@@ -363,6 +363,8 @@ Namespace Model.Providers.Database
             Finally
                 If Not itDr Is Nothing Then
                     itDr.Close()
+                Else
+                    sqlConnection.Close()
                 End If
             End Try
             ' Output parameters such as @TotalCount are only filled in once the reader has been
@@ -485,6 +487,8 @@ Namespace Model.Providers.Database
             Finally
                 If Not itDr Is Nothing Then
                     itDr.Close()
+                Else
+                    connection.Close()
                 End If
             End Try
             ' Same ordering rule as the group load: @TotalCount can only be read after
