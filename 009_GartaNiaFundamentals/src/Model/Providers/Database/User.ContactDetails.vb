@@ -225,7 +225,12 @@ Namespace Model.Providers.Database
             ' CloseConnection hands the connection to the reader, so closing the reader closes the
             ' connection. The caller must close the reader, as the Finally blocks in this class
             ' do.
-            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
 
         Private Function GetPhoneNumberByListIdAndOutlookPhoneType(ByVal itemsIdList As String,
