@@ -371,10 +371,10 @@ Namespace Model.Providers.Database
                 dr = dbCmd.ExecuteReader(CommandBehavior.CloseConnection)
 
                 While dr.Read
-                    ' Hash and salt are trimmed before use, so the comparison runs on the trimmed
-                    ' values.
+                    ' The hash is trimmed before use; the salt is used exactly as stored, since it
+                    ' was appended untrimmed when the password was hashed.
                     Dim hashedValue As String = dr.Item("Hash").ToString().Trim
-                    Dim salt As String = dr.Item("Salt").ToString().Trim
+                    Dim salt As String = dr.Item("Salt").ToString()
                     Dim encoder As Scrypt.ScryptEncoder = New Scrypt.ScryptEncoder()
 
                     Dim passwordToCompare = password & salt
