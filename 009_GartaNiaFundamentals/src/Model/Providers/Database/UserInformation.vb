@@ -91,10 +91,15 @@ Namespace Model.Providers.Database
          cmd.Parameters.Add("@SettingId", SqlDbType.Int).Value = settingId
          cmd.CommandType = CommandType.StoredProcedure
 
-         ' The connection is not disposed here. CommandBehavior.CloseConnection ties it to the
+         ' Once a reader is returned the connection is not disposed here. CommandBehavior.CloseConnection ties it to the
          ' returned reader, and it is released only when the caller closes that reader.
          connection.Open()
-         Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+         Try
+            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+         Catch
+            connection.Dispose()
+            Throw
+         End Try
 
       End Function
 
