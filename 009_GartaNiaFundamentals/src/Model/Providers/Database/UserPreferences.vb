@@ -135,7 +135,12 @@ Namespace Model.Providers.Database
             conn.Open()
             ' The connection stays open for the lifetime of the reader and is closed only when the
             ' reader is closed.
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                conn.Close()
+                Throw
+            End Try
 
         End Function
         ''' <summary>
@@ -420,7 +425,6 @@ Namespace Model.Providers.Database
 
                     appPref.Id = dataReader.Id
                     appPref.Xml = ConvertApplicationPreferencesToNewFormat(dataReader.Preferences)
-                    appPref.Xml = dataReader.Preferences
                     appPref.UnPackXml()
 
                     applicationList.Add(appPref)
