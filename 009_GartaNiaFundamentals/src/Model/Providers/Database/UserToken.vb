@@ -61,28 +61,30 @@ Namespace Model.Providers.Database
         Dim domain As String = split(0)
         Dim userAccount As String = split(1)
 
-        Dim conn As New SqlConnection(DatabaseProvider.ConnectionString)
+        Using conn As New SqlConnection(DatabaseProvider.ConnectionString)
 
-        ' SchemaName is joined directly in front of the procedure name, so it must include its own
-        ' trailing separator.
-        Dim comm As New SqlCommand(DatabaseProvider.SchemaName & "User_GetIdByAccount", conn)
-        comm.CommandType = CommandType.StoredProcedure
+          ' SchemaName is joined directly in front of the procedure name, so it must include its own
+          ' trailing separator.
+          Using comm As New SqlCommand(DatabaseProvider.SchemaName & "User_GetIdByAccount", conn)
+            comm.CommandType = CommandType.StoredProcedure
 
-        comm.Parameters.Add("@Account", SqlDbType.NVarChar, 255).Value = userAccount
-        comm.Parameters.Add("@Domain", SqlDbType.NVarChar, 50).Value = domain
-        comm.Parameters.Add("@ReturnValue", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
+            comm.Parameters.Add("@Account", SqlDbType.NVarChar, 255).Value = userAccount
+            comm.Parameters.Add("@Domain", SqlDbType.NVarChar, 50).Value = domain
+            comm.Parameters.Add("@ReturnValue", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
 
-        conn.Open()
-        comm.ExecuteNonQuery()
-        conn.Close()
+            conn.Open()
+            comm.ExecuteNonQuery()
+            conn.Close()
 
-        ' The id is the procedure's RETURN value, not an output parameter or a result row.
-        Dim userId As Integer = CInt(comm.Parameters("@ReturnValue").Value)
+            ' The id is the procedure's RETURN value, not an output parameter or a result row.
+            Dim userId As Integer = CInt(comm.Parameters("@ReturnValue").Value)
 
-        comm.Dispose()
-        conn.Dispose()
+            comm.Dispose()
+            conn.Dispose()
 
-        Return userId
+            Return userId
+          End Using
+        End Using
       Else
         Return 0
       End If
