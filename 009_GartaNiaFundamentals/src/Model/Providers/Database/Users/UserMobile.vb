@@ -61,9 +61,12 @@ Namespace Model.Providers.Database.Users
       comm.Parameters.Add("@guid", SqlDbType.UniqueIdentifier).Direction = ParameterDirection.Output
       comm.CommandType = CommandType.StoredProcedure
 
-      conn.Open()
-      comm.ExecuteNonQuery()
-      conn.Close()
+      Try
+        conn.Open()
+        comm.ExecuteNonQuery()
+      Finally
+        conn.Close()
+      End Try
 
       ' Output parameters are read only after ExecuteNonQuery has finished.
       Dim o As Object = comm.Parameters("@guid").Value
@@ -108,11 +111,16 @@ Namespace Model.Providers.Database.Users
       comm.Parameters.Add("@deviceId", SqlDbType.NVarChar, 200).Value = deviceId
       comm.CommandType = CommandType.StoredProcedure
 
-      conn.Open()
+      Try
+        conn.Open()
 
-      ' With CloseConnection, closing the reader closes the connection. Dropping that flag would
-      ' leave every loaded connection open.
-      Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+        ' With CloseConnection, closing the reader closes the connection. Dropping that flag would
+        ' leave every loaded connection open.
+        Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        conn.Close()
+        Throw
+      End Try
 
     End Function
 
@@ -221,9 +229,12 @@ Namespace Model.Providers.Database.Users
       comm.Parameters.Add("@CurrentConnectionCount", SqlDbType.Int).Direction = ParameterDirection.Output
       comm.CommandType = CommandType.StoredProcedure
 
-      conn.Open()
-      comm.ExecuteNonQuery()
-      conn.Close()
+      Try
+        conn.Open()
+        comm.ExecuteNonQuery()
+      Finally
+        conn.Close()
+      End Try
 
       Dim o As Object = comm.Parameters("@CurrentConnectionCount").Value
 
