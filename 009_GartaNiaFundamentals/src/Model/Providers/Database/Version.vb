@@ -40,11 +40,14 @@ Namespace Model.Providers.Database
       sqlCommand.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
 
       sqlCommand.CommandType = CommandType.StoredProcedure
-      sqlConnection.Open()
-      sqlCommand.ExecuteNonQuery()
-      ' A return value is filled in once ExecuteNonQuery completes, so it can still be read after
-      ' Close.
-      sqlConnection.Close()
+      Try
+        sqlConnection.Open()
+        sqlCommand.ExecuteNonQuery()
+      Finally
+        ' A return value is filled in once ExecuteNonQuery completes, so it can still be read after
+        ' Close.
+        sqlConnection.Close()
+      End Try
 
       Dim returnValue As Boolean = CType(sqlCommand.Parameters("@ReturnId").Value, Boolean)
 
@@ -226,10 +229,13 @@ Namespace Model.Providers.Database
       sqlCommand.Parameters.Add("@VersionId", SqlDbType.Int).Value = versionId
 
       sqlCommand.CommandType = CommandType.StoredProcedure
-      sqlConnection.Open()
+      Try
+        sqlConnection.Open()
 
-      sqlCommand.ExecuteNonQuery()
-      sqlConnection.Close()
+        sqlCommand.ExecuteNonQuery()
+      Finally
+        sqlConnection.Close()
+      End Try
     End Sub
 
     ''' <summary>
