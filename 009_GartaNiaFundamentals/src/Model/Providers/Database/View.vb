@@ -70,11 +70,14 @@ Public Class View
     Dim cn As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
     Dim cm As New SqlClient.SqlCommand("View_Delete", cn)
 
-    cm.Parameters.Add("@viewId", SqlDbType.Int).Value = viewId
-    cm.CommandType = CommandType.StoredProcedure
-    cn.Open()
-    cm.ExecuteNonQuery()
-    cn.Close()
+    Try
+      cm.Parameters.Add("@viewId", SqlDbType.Int).Value = viewId
+      cm.CommandType = CommandType.StoredProcedure
+      cn.Open()
+      cm.ExecuteNonQuery()
+    Finally
+      cn.Close()
+    End Try
   End Sub
 
   ''' <summary>
@@ -182,7 +185,12 @@ Public Class View
     cm.CommandType = CommandType.StoredProcedure
     cn.Open()
     ' Closing the reader closes cn, so every caller must close the wrapper in a Finally block.
-    Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+    Try
+      Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+    Catch
+      cn.Close()
+      Throw
+    End Try
   End Function
 
   ''' <summary>
@@ -249,7 +257,12 @@ Public Class View
     cm.Parameters.Add("@ViewId", SqlDbType.Int).Value = viewId
     cm.CommandType = CommandType.StoredProcedure
     cn.Open()
-    Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+    Try
+      Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+    Catch
+      cn.Close()
+      Throw
+    End Try
   End Function
 
   Private Class ViewLoadById
