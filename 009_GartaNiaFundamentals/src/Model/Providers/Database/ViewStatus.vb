@@ -60,7 +60,7 @@ Public Class ViewStatus
     ' existed on entry.
     Dim view As Model.View = DatabaseProvider.View.LoadById(viewId)
 
-    Dim statusList As GartaNiaObjectList(Of Model.ViewStatus)
+    Dim statusList As New GartaNiaObjectList(Of Model.ViewStatus)
     If Not view Is Nothing Then
       statusList = DatabaseProvider.ViewStatus.LoadByView(view)
     End If
