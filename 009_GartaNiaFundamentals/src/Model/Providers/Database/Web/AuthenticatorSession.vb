@@ -60,8 +60,8 @@ Public Class AuthenticatorSession
   End Sub
 
   ''' <summary>
-  ''' Returns Nothing when no row matches and also when loading throws, because the Catch block is
-  ''' empty. Only the first row is used, so the ordering that makes it the latest is left to the
+  ''' Returns Nothing when no row matches; an exception while loading is passed on to the caller.
+  ''' Only the first row is used, so the ordering that makes it the latest is left to the
   ''' procedure.
   ''' </summary>
   Public Overrides Function GetLatestSession(userId As Integer, sessionKey As String) As Fundamentals.Model.Web.AuthenticatorSession
@@ -73,7 +73,6 @@ Public Class AuthenticatorSession
         returnValue = New GartaNia.Fundamentals.Model.Web.AuthenticatorSession(DatabaseProvider)
         FillProperties(returnValue, dr)
       End If
-    Catch ex As Exception
     Finally
       If dr IsNot Nothing Then dr.Close()
     End Try
