@@ -31,13 +31,14 @@ Public Class IPAddress
   ''' Removes the record by address text, not by id.
   ''' </summary>
   Public Overrides Sub Delete(IPAddress As String)
-    Dim cn As SqlConnection = New SqlConnection(DatabaseProvider.ConnectionString)
-    Dim cm As SqlCommand = New SqlCommand("IPAddress_Delete", cn)
-    cm.Parameters.Add("@IPAddress", SqlDbType.NVarChar).Value = IPAddress
-    cm.CommandType = CommandType.StoredProcedure
-    cn.Open()
-    cm.ExecuteNonQuery()
-    cn.Close()
+    Using cn As SqlConnection = New SqlConnection(DatabaseProvider.ConnectionString)
+      Dim cm As SqlCommand = New SqlCommand("IPAddress_Delete", cn)
+      cm.Parameters.Add("@IPAddress", SqlDbType.NVarChar, 15).Value = IPAddress
+      cm.CommandType = CommandType.StoredProcedure
+      cn.Open()
+      cm.ExecuteNonQuery()
+      cn.Close()
+    End Using
   End Sub
 
   ''' <summary>
@@ -70,15 +71,16 @@ Public Class IPAddress
   ''' first.
   ''' </summary>
   Public Overrides Sub SetLoginState(iPAddress As String, blocked As Boolean, attempts As Integer)
-    Dim cn As SqlConnection = New SqlConnection(DatabaseProvider.ConnectionString)
-    Dim cm As SqlCommand = New SqlCommand("IPAddress_SetLoginState", cn)
-    cm.Parameters.Add("@IPAddress", SqlDbType.NVarChar).Value = iPAddress
-    cm.Parameters.Add("@Blocked", SqlDbType.Bit).Value = blocked
-    cm.Parameters.Add("@Attempts", SqlDbType.Int).Value = attempts
-    cm.CommandType = CommandType.StoredProcedure
-    cn.Open()
-    cm.ExecuteNonQuery()
-    cn.Close()
+    Using cn As SqlConnection = New SqlConnection(DatabaseProvider.ConnectionString)
+      Dim cm As SqlCommand = New SqlCommand("IPAddress_SetLoginState", cn)
+      cm.Parameters.Add("@IPAddress", SqlDbType.NVarChar, 15).Value = iPAddress
+      cm.Parameters.Add("@Blocked", SqlDbType.Bit).Value = blocked
+      cm.Parameters.Add("@Attempts", SqlDbType.Int).Value = attempts
+      cm.CommandType = CommandType.StoredProcedure
+      cn.Open()
+      cm.ExecuteNonQuery()
+      cn.Close()
+    End Using
   End Sub
 
 
