@@ -36,8 +36,11 @@ Public Class SmsConfirmation
         cmd.CommandType = CommandType.StoredProcedure
 
         connection.Open()
-        cmd.ExecuteNonQuery()
-        connection.Close()
+        Try
+            cmd.ExecuteNonQuery()
+        Finally
+            connection.Close()
+        End Try
     End Sub
 
     ''' <summary>
@@ -61,10 +64,13 @@ Public Class SmsConfirmation
         sc.CommandType = CommandType.StoredProcedure
 
         connection.Open()
-        sc.ExecuteNonQuery()
-        ' @ReturnId is filled once ExecuteNonQuery completes, and it stays readable after the
-        ' connection closes. That is why the id is read below, after Close.
-        connection.Close()
+        Try
+            sc.ExecuteNonQuery()
+        Finally
+            ' @ReturnId is filled once ExecuteNonQuery completes, and it stays readable after the
+            ' connection closes. That is why the id is read below, after Close.
+            connection.Close()
+        End Try
         ' set new Id created by Database into object
         smsConfirmation.SmsConfirmationId = CInt(sc.Parameters("@ReturnId").Value)
         connection.Dispose()
@@ -135,7 +141,12 @@ Public Class SmsConfirmation
         ' CommandBehavior.CloseConnection hands ownership of the connection opened above to the
         ' reader. Closing the reader closes the connection, so every caller must close the wrapper
         ' in a Finally block.
-        Return sc.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return sc.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            connection.Close()
+            Throw
+        End Try
     End Function
 
     ''' <summary>
