@@ -80,7 +80,12 @@ Namespace Model.Providers.Database.Web
 
 			' With CloseConnection, closing the reader also closes this connection. Whoever
 			' receives the reader must close it, or the connection stays open.
-			Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				conn.Close()
+				Throw
+			End Try
 		End Function
 
 		Public Overrides Function LoadByGuid(webColorTypeGuid As Guid) As Model.Web.WebColorType
@@ -144,9 +149,12 @@ Namespace Model.Providers.Database.Web
 
 			cmd.CommandType = CommandType.StoredProcedure
 
-			conn.Open()
-			cmd.ExecuteNonQuery()
-			conn.Close()
+			Try
+				conn.Open()
+				cmd.ExecuteNonQuery()
+			Finally
+				conn.Close()
+			End Try
 		End Sub
 
 		''' <summary>
@@ -186,10 +194,13 @@ Namespace Model.Providers.Database.Web
 			End With
 
 			cmd.CommandType = CommandType.StoredProcedure
-			conn.Open()
+			Try
+				conn.Open()
 
-			cmd.ExecuteNonQuery()
-			conn.Close()
+				cmd.ExecuteNonQuery()
+			Finally
+				conn.Close()
+			End Try
 
 			' The return value is filled once ExecuteNonQuery has finished, so it can still be
 			' read after the connection is closed.
