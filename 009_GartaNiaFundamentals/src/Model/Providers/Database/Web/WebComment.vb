@@ -32,7 +32,7 @@ Namespace Model.Providers.Database.Web
 
             ' The wrapper takes over the reader. Leaving the Using block is what releases the
             ' reader and, through CloseConnection, the connection.
-            Using dr As New WebCommentLoadById(WebCommentLoadById_DR(WebCommentId))
+            Using reader As SqlClient.SqlDataReader = WebCommentLoadById_DR(WebCommentId), dr As New WebCommentLoadById(reader)
                 ' Only the first row is used. If the procedure returns more than one row, the rest
                 ' are skipped.
                 If dr.Read Then
@@ -59,7 +59,12 @@ Namespace Model.Providers.Database.Web
             cmd.Parameters.Add("@WebCommentId", SqlDbType.Int).Value = WebCommentId
             c.Open()
 
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                c.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -101,8 +106,11 @@ Namespace Model.Providers.Database.Web
             cmd.Parameters.Add("@WebCommentId", SqlDbType.Int).Value = WebCommentId
             cmd.CommandType = System.Data.CommandType.StoredProcedure
             c.Open()
-            cmd.ExecuteNonQuery()
-            c.Close()
+            Try
+                cmd.ExecuteNonQuery()
+            Finally
+                c.Close()
+            End Try
         End Sub
 
 #End Region
@@ -182,8 +190,11 @@ Namespace Model.Providers.Database.Web
 
             cmd.CommandType = CommandType.StoredProcedure
             c.Open()
-            cmd.ExecuteNonQuery()
-            c.Close()
+            Try
+                cmd.ExecuteNonQuery()
+            Finally
+                c.Close()
+            End Try
 
             ' The procedure's RETURN value is written back onto the passed object, so after Save
             ' the caller's instance carries the database id. A ReturnValue parameter is filled
