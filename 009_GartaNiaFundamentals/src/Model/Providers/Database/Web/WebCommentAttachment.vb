@@ -255,8 +255,11 @@ Namespace Model.Providers.Database.Web
             cm.Parameters.Add("@WebCommentAttachmentId", SqlDbType.Int).Value = WebCommentAttachmentId
             cm.CommandType = CommandType.StoredProcedure
             dc.Open()
-            cm.ExecuteNonQuery()
-            dc.Close()
+            Try
+                cm.ExecuteNonQuery()
+            Finally
+                dc.Close()
+            End Try
         End Sub
 
 #End Region
@@ -317,8 +320,11 @@ Namespace Model.Providers.Database.Web
             End With
             cm.CommandType = CommandType.StoredProcedure
             dc.Open()
-            cm.ExecuteNonQuery()
-            dc.Close()
+            Try
+                cm.ExecuteNonQuery()
+            Finally
+                dc.Close()
+            End Try
             ' A return value parameter is only filled once the command has finished, so it is read
             ' after execution. Writing it back to the object means an inserted attachment leaves
             ' Save carrying its new id, and a second Save of the same object sends a non-zero id.
