@@ -36,8 +36,11 @@ Namespace Model.Providers.Database.Web
 
 			' The connection is opened only for this one call and closed straight after it.
 			dbCnDelete.Open()
-			spCommand.ExecuteNonQuery()
-			dbCnDelete.Close()
+			Try
+				spCommand.ExecuteNonQuery()
+			Finally
+				dbCnDelete.Close()
+			End Try
 		End Sub 'Delete
 
 		''' <summary>
@@ -51,8 +54,11 @@ Namespace Model.Providers.Database.Web
 			spCommand.CommandType = CommandType.StoredProcedure
 
 			dbConDelete.Open()
-			spCommand.ExecuteNonQuery()
-			dbConDelete.Close()
+			Try
+				spCommand.ExecuteNonQuery()
+			Finally
+				dbConDelete.Close()
+			End Try
 		End Sub 'DeleteObsoleteEditedDocuments
 
 		''' <summary>
@@ -97,8 +103,11 @@ Namespace Model.Providers.Database.Web
 			spCommand.CommandType = CommandType.StoredProcedure
 
 			dbConSave.Open()
-			spCommand.ExecuteNonQuery()
-			dbConSave.Close()
+			Try
+				spCommand.ExecuteNonQuery()
+			Finally
+				dbConSave.Close()
+			End Try
 
 			' Writing the returned id back into the model matters. If the same object is saved
 			' again, its id is no longer 0, so Created is not re-stamped. For example, a new
@@ -308,7 +317,12 @@ Namespace Model.Providers.Database.Web
 			' CloseConnection ties the connection's lifetime to the reader. The connection cannot
 			' be closed or disposed here because the caller still reads through it. It is released
 			' only when the reader is closed, so every caller must close what it gets back.
-			Return spCommand.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return spCommand.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				dbCnGetList.Close()
+				Throw
+			End Try
 		End Function 'WebEditedDocumentLoadByToken_DR
 
 		''' <summary>
@@ -518,7 +532,12 @@ Namespace Model.Providers.Database.Web
 			dbCnGetList.Open()
 			' Same ownership rule as the token loader: the returned reader holds the open
 			' connection until it is closed.
-			Return spCommand.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return spCommand.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				dbCnGetList.Close()
+				Throw
+			End Try
 		End Function 'WebEditedDocumentLoadLatestByDocumentId_DR
 
 		''' <summary>
@@ -723,7 +742,13 @@ Namespace Model.Providers.Database.Web
 			dbCnGetList.Open()
 			' The reader is returned still open. Its connection closes only when the reader is
 			' closed in LoadObsoleteEditedDocuments.
-			Dim dr As SqlDataReader = spCommand.ExecuteReader(CommandBehavior.CloseConnection)
+			Dim dr As SqlDataReader = Nothing
+			Try
+				dr = spCommand.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				dbCnGetList.Close()
+				Throw
+			End Try
 
 			Return dr
 		End Function 'WebEditedDocumentLoadObsolete_DR
@@ -935,7 +960,13 @@ Namespace Model.Providers.Database.Web
 			dbCnGetList.Open()
 			' The reader is returned still open. Its connection closes only when the reader is
 			' closed in LoadCorrectEditedDocuments.
-			Dim dr As SqlDataReader = spCommand.ExecuteReader(CommandBehavior.CloseConnection)
+			Dim dr As SqlDataReader = Nothing
+			Try
+				dr = spCommand.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				dbCnGetList.Close()
+				Throw
+			End Try
 
 			Return dr
 		End Function 'WebEditedDocumentLoadCorrect_DR
