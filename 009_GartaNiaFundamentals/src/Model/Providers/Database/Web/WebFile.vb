@@ -89,9 +89,12 @@ Namespace Model.Providers.Database.Web
       ' The command text is a procedure name, so CommandType must be StoredProcedure before
       ' ExecuteNonQuery runs.
       cmd.CommandType = CommandType.StoredProcedure
-      db.Open()
-      cmd.ExecuteNonQuery()
-      db.Close()
+      Try
+        db.Open()
+        cmd.ExecuteNonQuery()
+      Finally
+        db.Close()
+      End Try
     End Sub
 
     ''' <summary>
@@ -150,10 +153,13 @@ Namespace Model.Providers.Database.Web
       ' This must be set before execution, or "WebFile_Save" would be sent as plain SQL text. In
       ' that case the ReturnValue parameter would not be filled.
       cmd.CommandType = CommandType.StoredProcedure
-      db.Open()
-      cmd.ExecuteNonQuery()
-      db.Close()
-      db.Dispose()
+      Try
+        db.Open()
+        cmd.ExecuteNonQuery()
+      Finally
+        db.Close()
+        db.Dispose()
+      End Try
       ' The return value is read from the command's parameter collection, so it is still available
       ' after the connection is closed and disposed. It is only filled in once ExecuteNonQuery has
       ' returned.
