@@ -166,8 +166,11 @@ Namespace Model.Providers.Database.Web
 			cmd.Parameters.Add("@WebFolderId", System.Data.SqlDbType.Int).Value = webFolderId
 			cmd.CommandType = System.Data.CommandType.StoredProcedure
 			cn.Open()
-			cmd.ExecuteNonQuery()
-			cn.Close()
+			Try
+				cmd.ExecuteNonQuery()
+			Finally
+				cn.Close()
+			End Try
 		End Sub
 #End Region
 
@@ -203,8 +206,11 @@ Namespace Model.Providers.Database.Web
 			End With
 			cmd.CommandType = System.Data.CommandType.StoredProcedure
 			cn.Open()
-			cmd.ExecuteNonQuery()
-			cn.Close()
+			Try
+				cmd.ExecuteNonQuery()
+			Finally
+				cn.Close()
+			End Try
 			' ReturnValue parameters are only filled once the command has executed, so this read
 			' must stay after ExecuteNonQuery.
 			webFolder.WebFolderId = CInt(cmd.Parameters("@ReturnId").Value)
@@ -226,8 +232,12 @@ Namespace Model.Providers.Database.Web
 			' A DBNull result becomes an empty string through ToString. If the procedure returns
 			' no row at all, ExecuteScalar gives Nothing and this line throws
 			' NullReferenceException.
-			Dim returnValue As String = cmd.ExecuteScalar.ToString
-			cn.Close()
+			Dim returnValue As String = Nothing
+			Try
+				returnValue = cmd.ExecuteScalar.ToString
+			Finally
+				cn.Close()
+			End Try
 			cn.Dispose()
 			Return returnValue
 		End Function
@@ -707,7 +717,12 @@ Namespace Model.Providers.Database.Web
 			cn.Open()
 			' CloseConnection ties the connection to the reader: closing the reader also closes
 			' the connection, which is why cn is not closed here.
-			Return cmd.ExecuteReader(System.Data.CommandBehavior.CloseConnection)
+			Try
+				Return cmd.ExecuteReader(System.Data.CommandBehavior.CloseConnection)
+			Catch
+				cn.Close()
+				Throw
+			End Try
 		End Function
 
 		Private Function WebFolderLoadAll_DR() As Microsoft.Data.SqlClient.SqlDataReader
