@@ -61,9 +61,12 @@ Namespace Model.Providers.Database.Web
             End With
             SQLCommand.CommandType = CommandType.StoredProcedure
 
-            SQLConnection.Open()
-            SQLCommand.ExecuteNonQuery()
-            SQLConnection.Close()
+            Try
+                SQLConnection.Open()
+                SQLCommand.ExecuteNonQuery()
+            Finally
+                SQLConnection.Close()
+            End Try
 
             ' Return and output parameters are filled once ExecuteNonQuery completes, so reading
             ' this after Close is valid. A procedure that ends without a RETURN value gives 0
@@ -95,9 +98,12 @@ Namespace Model.Providers.Database.Web
             End With
             SQLCommand.CommandType = CommandType.StoredProcedure
 
-            SQLConnection.Open()
-            SQLCommand.ExecuteNonQuery()
-            SQLConnection.Close()
+            Try
+                SQLConnection.Open()
+                SQLCommand.ExecuteNonQuery()
+            Finally
+                SQLConnection.Close()
+            End Try
 
             Dim result As Integer = CInt(SQLCommand.Parameters("@RecordLikeCount").Value)
 
@@ -122,9 +128,12 @@ Namespace Model.Providers.Database.Web
             End With
             SQLCommand.CommandType = CommandType.StoredProcedure
 
-            SQLConnection.Open()
-            SQLCommand.ExecuteNonQuery()
-            SQLConnection.Close()
+            Try
+                SQLConnection.Open()
+                SQLCommand.ExecuteNonQuery()
+            Finally
+                SQLConnection.Close()
+            End Try
 
             Dim result As Integer = CInt(SQLCommand.Parameters("@RecordLikeCount").Value)
 
@@ -143,10 +152,12 @@ Namespace Model.Providers.Database.Web
             Dim objects As New GartaNiaObjectList(Of Model.Web.WebLike)
 
             Dim dr As WebLikeLoadAll = Nothing
+            Dim reader As SqlDataReader = Nothing
             Try
                 ' The reader owns its connection. Closing dr in Finally also closes the connection
                 ' opened in WebLikeLoadAll_DR, even when FillProperties throws.
-                dr = New WebLikeLoadAll(WebLikeLoadAll_DR)
+                reader = WebLikeLoadAll_DR()
+                dr = New WebLikeLoadAll(reader)
 
                 While dr.Read
                     Dim objectData As Model.Web.WebLike = Model.Web.WebLike.Create(DatabaseProvider)
@@ -156,6 +167,7 @@ Namespace Model.Providers.Database.Web
                 End While
             Finally
                 If Not (dr Is Nothing) Then dr.Close()
+                If dr Is Nothing AndAlso reader IsNot Nothing Then reader.Close()
             End Try
 
             Return objects
@@ -188,7 +200,12 @@ Namespace Model.Providers.Database.Web
             SQLCommand.CommandType = CommandType.StoredProcedure
 
             SQLConnection.Open()
-            Return SQLCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return SQLCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                SQLConnection.Dispose()
+                Throw
+            End Try
 
         End Function
 
@@ -323,9 +340,12 @@ Namespace Model.Providers.Database.Web
             End With
             SQLCommand.CommandType = CommandType.StoredProcedure
 
-            SQLConnection.Open()
-            SQLCommand.ExecuteNonQuery()
-            SQLConnection.Close()
+            Try
+                SQLConnection.Open()
+                SQLCommand.ExecuteNonQuery()
+            Finally
+                SQLConnection.Close()
+            End Try
 
             ' CBool turns 0 into False and any other returned value into True.
             Dim result As Boolean = CBool(SQLCommand.Parameters("@IsExist").Value)
