@@ -164,8 +164,11 @@ Namespace Model.Providers.Database.Web
             SQLCommand.CommandType = CommandType.StoredProcedure
 
             SQLConnection.Open()
-            SQLCommand.ExecuteNonQuery()
-            SQLConnection.Close()
+            Try
+                SQLCommand.ExecuteNonQuery()
+            Finally
+                SQLConnection.Close()
+            End Try
 
         End Sub
 
@@ -190,8 +193,11 @@ Namespace Model.Providers.Database.Web
             SQLCommand.CommandType = CommandType.StoredProcedure
 
             SQLConnection.Open()
-            SQLCommand.ExecuteNonQuery()
-            SQLConnection.Close()
+            Try
+                SQLCommand.ExecuteNonQuery()
+            Finally
+                SQLConnection.Close()
+            End Try
 
         End Sub
 
@@ -213,8 +219,11 @@ Namespace Model.Providers.Database.Web
             SQLCommand.CommandType = CommandType.StoredProcedure
 
             SQLConnection.Open()
-            SQLCommand.ExecuteNonQuery()
-            SQLConnection.Close()
+            Try
+                SQLCommand.ExecuteNonQuery()
+            Finally
+                SQLConnection.Close()
+            End Try
 
         End Sub
 
