@@ -110,7 +110,12 @@ Public Class WebMenuDesign
 
 		' CloseConnection ties the connection's life to the reader. Closing the reader also closes
 		' the connection, which is why each caller closes it in a Finally block.
-		Return dbcom.ExecuteReader(CommandBehavior.CloseConnection)
+		Try
+			Return dbcom.ExecuteReader(CommandBehavior.CloseConnection)
+		Catch
+			dbcon.Dispose()
+			Throw
+		End Try
 
 	End Function
 
@@ -134,8 +139,12 @@ Public Class WebMenuDesign
 		dbcom.CommandType = CommandType.StoredProcedure
 
 		dbcon.Open()
-		dbcom.ExecuteNonQuery()
-		dbcon.Close()
+		Try
+			dbcom.ExecuteNonQuery()
+		Finally
+			dbcon.Close()
+			dbcon.Dispose()
+		End Try
 
 	End Sub
 
@@ -162,7 +171,12 @@ Public Class WebMenuDesign
 
 		' The ReturnValue parameter is filled only after the command has run, so it must not be
 		' read before this call.
-		dbcom.ExecuteNonQuery()
+		Try
+			dbcom.ExecuteNonQuery()
+		Catch
+			dbcon.Dispose()
+			Throw
+		End Try
 
 		' Closing the connection before reading @ReturnId is fine, because the value stays in the
 		' parameter collection after execution.
@@ -229,7 +243,12 @@ Public Class WebMenuDesign
 		dbcom.CommandType = CommandType.StoredProcedure
 
 		dbcon.Open()
-		dbcom.ExecuteNonQuery()
+		Try
+			dbcom.ExecuteNonQuery()
+		Catch
+			dbcon.Dispose()
+			Throw
+		End Try
 		dbcon.Close()
 
 		' The returned id is written back onto the passed object. After an insert, the same object
@@ -323,7 +342,12 @@ Public Class WebMenuDesign
 
 		dbcon.Open()
 
-		Return dbcom.ExecuteReader(CommandBehavior.CloseConnection)
+		Try
+			Return dbcom.ExecuteReader(CommandBehavior.CloseConnection)
+		Catch
+			dbcon.Dispose()
+			Throw
+		End Try
 
 	End Function
 
@@ -417,7 +441,12 @@ Public Class WebMenuDesign
 
 		dbcon.Open()
 
-		Return dbcom.ExecuteReader(CommandBehavior.CloseConnection)
+		Try
+			Return dbcom.ExecuteReader(CommandBehavior.CloseConnection)
+		Catch
+			dbcon.Dispose()
+			Throw
+		End Try
 
 	End Function
 
