@@ -109,7 +109,12 @@ Namespace Model.Providers.Database.Web
             Command.CommandType = Data.CommandType.StoredProcedure
             Command.Parameters.Add("@WebPartId", Data.SqlDbType.Int).Value = WebPartId
             Connection.Open()
-            Return Command.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return Command.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                Connection.Close()
+                Throw
+            End Try
         End Function
 #End Region
 #Region " Delete "
@@ -120,8 +125,11 @@ Namespace Model.Providers.Database.Web
             Command.Parameters.Add("@WebPartId", Data.SqlDbType.Int).Value = WebPartId
             Command.CommandType = Data.CommandType.StoredProcedure
             Connection.Open()
-            Command.ExecuteNonQuery()
-            Connection.Close()
+            Try
+                Command.ExecuteNonQuery()
+            Finally
+                Connection.Close()
+            End Try
         End Sub
 #End Region
 #Region " Save "
@@ -191,8 +199,11 @@ Namespace Model.Providers.Database.Web
             Command.CommandType = Data.CommandType.StoredProcedure
 
             Connection.Open()
-            Command.ExecuteNonQuery()
-            Connection.Close()
+            Try
+                Command.ExecuteNonQuery()
+            Finally
+                Connection.Close()
+            End Try
 
             ' This is read after ExecuteNonQuery. If the procedure raises an error, the exception
             ' leaves the method before this line, and WebPart.WebPartId keeps its old value.
@@ -217,8 +228,11 @@ Namespace Model.Providers.Database.Web
             command.CommandType = Data.CommandType.StoredProcedure
 
             connection.Open()
-            command.ExecuteNonQuery()
-            connection.Close()
+            Try
+                command.ExecuteNonQuery()
+            Finally
+                connection.Close()
+            End Try
         End Sub
 
         ''' <summary>
@@ -234,8 +248,11 @@ Namespace Model.Providers.Database.Web
             command.CommandType = Data.CommandType.StoredProcedure
 
             connection.Open()
-            command.ExecuteNonQuery()
-            connection.Close()
+            Try
+                command.ExecuteNonQuery()
+            Finally
+                connection.Close()
+            End Try
         End Sub
 
         ''' <summary>
@@ -248,8 +265,11 @@ Namespace Model.Providers.Database.Web
             command.Parameters.Add("@WebPartId", Data.SqlDbType.Int).Value = webPartId
             command.CommandType = Data.CommandType.StoredProcedure
             connection.Open()
-            command.ExecuteNonQuery()
-            connection.Close()
+            Try
+                command.ExecuteNonQuery()
+            Finally
+                connection.Close()
+            End Try
         End Sub
 
         ''' <summary>
@@ -263,8 +283,11 @@ Namespace Model.Providers.Database.Web
             command.Parameters.Add("@WebPartId", Data.SqlDbType.Int).Value = webPartId
             command.CommandType = Data.CommandType.StoredProcedure
             connection.Open()
-            command.ExecuteNonQuery()
-            connection.Close()
+            Try
+                command.ExecuteNonQuery()
+            Finally
+                connection.Close()
+            End Try
         End Sub
 
         ''' <summary>
@@ -282,8 +305,11 @@ Namespace Model.Providers.Database.Web
             command.CommandType = Data.CommandType.StoredProcedure
 
             connection.Open()
-            command.ExecuteNonQuery()
-            connection.Close()
+            Try
+                command.ExecuteNonQuery()
+            Finally
+                connection.Close()
+            End Try
         End Sub
 
 #Region " LoadAll "
