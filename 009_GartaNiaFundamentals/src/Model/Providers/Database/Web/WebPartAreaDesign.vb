@@ -117,7 +117,12 @@ Namespace Model.Providers.Database.Web
 
             oCommand.Parameters.Add("@WebPartAreaDesignId", SqlDbType.Int).Value = WebPartAreaDesignId
             oConnection.Open()
-            Return oCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return oCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                oConnection.Close()
+                Throw
+            End Try
         End Function
 
 #End Region
@@ -136,9 +141,12 @@ Namespace Model.Providers.Database.Web
             oCommand.Parameters.Add("@WebPartAreaDesignId", SqlDbType.Int).Value = WebPartAreaDesignId
             oCommand.CommandType = CommandType.StoredProcedure
 
-            oConnection.Open()
-            oCommand.ExecuteNonQuery()
-            oConnection.Close()
+            Try
+                oConnection.Open()
+                oCommand.ExecuteNonQuery()
+            Finally
+                oConnection.Close()
+            End Try
         End Sub
 
 #End Region
@@ -222,11 +230,14 @@ Namespace Model.Providers.Database.Web
             ' parameter list is fine.
             oCommand.CommandType = CommandType.StoredProcedure
 
-            oConnection.Open()
-            oCommand.ExecuteNonQuery()
-            ' Closing before reading @ReturnId is fine, because the return value is set on the
-            ' parameter once ExecuteNonQuery has completed.
-            oConnection.Close()
+            Try
+                oConnection.Open()
+                oCommand.ExecuteNonQuery()
+            Finally
+                ' Closing before reading @ReturnId is fine, because the return value is set on the
+                ' parameter once ExecuteNonQuery has completed.
+                oConnection.Close()
+            End Try
 
             ' The id comes from the RETURN status and is written back onto the caller's object.
             ' After Save, the object carries whatever id the procedure returned, 0 included. A SQL
@@ -309,7 +320,12 @@ Namespace Model.Providers.Database.Web
             Dim oCommand As New SqlClient.SqlCommand("WebPartAreaDesign_LoadAll", oConnection)
             oCommand.CommandType = CommandType.StoredProcedure
             oConnection.Open()
-            Return oCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return oCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                oConnection.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -379,7 +395,12 @@ Namespace Model.Providers.Database.Web
             oCommand.Parameters.Add("@ParentId", SqlDbType.Int).Value = parentId
             oCommand.Parameters.Add("@ParentType", SqlDbType.Int).Value = parentType
             oConnection.Open()
-            Return oCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return oCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                oConnection.Close()
+                Throw
+            End Try
         End Function
 
 #Region "Database wrapper classes"
