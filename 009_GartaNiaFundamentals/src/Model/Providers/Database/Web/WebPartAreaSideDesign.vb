@@ -114,8 +114,11 @@ Namespace Model.Providers.Database.Web
             sqlCommand.CommandType = Data.CommandType.StoredProcedure
 
             sqlConnection.Open()
-            sqlCommand.ExecuteNonQuery()
-            sqlConnection.Close()
+            Try
+                sqlCommand.ExecuteNonQuery()
+            Finally
+                sqlConnection.Close()
+            End Try
 
         End Sub
 
@@ -152,8 +155,11 @@ Namespace Model.Providers.Database.Web
             sqlCommand.CommandType = Data.CommandType.StoredProcedure
 
             sqlConnection.Open()
-            sqlCommand.ExecuteNonQuery()
-            sqlConnection.Close()
+            Try
+                sqlCommand.ExecuteNonQuery()
+            Finally
+                sqlConnection.Close()
+            End Try
 
             ' Overwrites the caller's id with whatever the procedure returned. A caller that saves
             ' a new object therefore gets the stored id both here and in the object.
