@@ -31,8 +31,11 @@ Public Class WebPartContentTemplate
         SQLCommand.CommandType = System.Data.CommandType.StoredProcedure
 
         SQLConnection.Open()
-        SQLCommand.ExecuteNonQuery()
-        SQLConnection.Close()
+        Try
+            SQLCommand.ExecuteNonQuery()
+        Finally
+            SQLConnection.Close()
+        End Try
     End Sub
 
     ''' <summary>
@@ -73,8 +76,11 @@ Public Class WebPartContentTemplate
         SQLCommand.CommandType = System.Data.CommandType.StoredProcedure
 
         SQLConnection.Open()
-        SQLCommand.ExecuteNonQuery()
-        SQLConnection.Close()
+        Try
+            SQLCommand.ExecuteNonQuery()
+        Finally
+            SQLConnection.Close()
+        End Try
 
         'Return the parameter value
         WebPartContentTemplate.WebPartContentTemplateId = CInt(SQLCommand.Parameters("@ReturnId").Value)
@@ -221,7 +227,7 @@ Public Class WebPartContentTemplate
 
         Dim SQLCommand As New Microsoft.Data.SqlClient.SqlCommand("WebPartContentTemplate_LoadByName", SQLConnection)
         SQLCommand.CommandType = System.Data.CommandType.StoredProcedure
-        SQLCommand.Parameters.Add("@Name", System.Data.SqlDbType.VarChar).Value = name
+        SQLCommand.Parameters.Add("@Name", System.Data.SqlDbType.NVarChar).Value = name
         ' The enum is sent as its underlying Integer value.
         SQLCommand.Parameters.Add("@Type", System.Data.SqlDbType.Int).Value = type
 
