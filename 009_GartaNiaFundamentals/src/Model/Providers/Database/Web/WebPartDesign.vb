@@ -41,9 +41,12 @@ Namespace Model.Providers.Database.Web
 			dbcommand.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
 			dbcommand.CommandType = CommandType.StoredProcedure
 
-			dbconnection.Open()
-			dbcommand.ExecuteNonQuery()
-			dbconnection.Close()
+			Try
+				dbconnection.Open()
+				dbcommand.ExecuteNonQuery()
+			Finally
+				dbconnection.Close()
+			End Try
 
 			' The return value is filled only after execution; any nonzero result converts to True
 			' and zero to False.
@@ -121,9 +124,12 @@ Namespace Model.Providers.Database.Web
 
 			dbcommand.CommandType = CommandType.StoredProcedure
 
-			dbconnection.Open()
-			dbcommand.ExecuteNonQuery()
-			dbconnection.Close()
+			Try
+				dbconnection.Open()
+				dbcommand.ExecuteNonQuery()
+			Finally
+				dbconnection.Close()
+			End Try
 
 		End Sub
 
@@ -159,9 +165,12 @@ Namespace Model.Providers.Database.Web
 
 			dbcommand.CommandType = CommandType.StoredProcedure
 
-			dbconnection.Open()
-			dbcommand.ExecuteNonQuery()
-			dbconnection.Close()
+			Try
+				dbconnection.Open()
+				dbcommand.ExecuteNonQuery()
+			Finally
+				dbconnection.Close()
+			End Try
 			' Overwrites the object's id even when updating, so the procedure must return the id
 			' for existing rows too.
 			WebPartDesign.WebPartDesignId = dbcommand.Parameters("@ReturnId").Value
