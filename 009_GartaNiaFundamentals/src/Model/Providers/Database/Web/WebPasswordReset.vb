@@ -59,15 +59,20 @@ Namespace Model.Providers.Database.Web
 		End Sub
 
 		''' <summary>
-		''' The connection is closed only when the returned reader is closed, which the caller must
-		''' do.
+		''' Once the reader is returned, the connection is closed only when that reader is closed,
+		''' which the caller must do.
 		''' </summary>
 		Private Function WebPasswordResetLoadById_DR(WebPasswordResetId As Integer) As SqlDataReader
 			Dim dbConnection As New SqlConnection(DatabaseProvider.ConnectionString)
 			Dim dbCommand As New SqlCommand("WebPasswordReset_LoadById", dbConnection) With {.CommandType = CommandType.StoredProcedure}
 			dbCommand.Parameters.Add("@WebPasswordResetId", SqlDbType.Int).Value = WebPasswordResetId
 			dbConnection.Open()
-			Return dbCommand.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return dbCommand.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				dbConnection.Close()
+				Throw
+			End Try
 		End Function
 
 		''' <summary>
@@ -83,8 +88,11 @@ Namespace Model.Providers.Database.Web
 			dbcommand.CommandType = CommandType.StoredProcedure
 
 			dbconnection.Open()
-			dbcommand.ExecuteNonQuery()
-			dbconnection.Close()
+			Try
+				dbcommand.ExecuteNonQuery()
+			Finally
+				dbconnection.Close()
+			End Try
 
 		End Sub
 
@@ -115,8 +123,11 @@ Namespace Model.Providers.Database.Web
 			dbcommand.CommandType = CommandType.StoredProcedure
 
 			dbconnection.Open()
-			dbcommand.ExecuteNonQuery()
-			dbconnection.Close()
+			Try
+				dbcommand.ExecuteNonQuery()
+			Finally
+				dbconnection.Close()
+			End Try
 			' The return value replaces the object's id, also on update, so the procedure must
 			' return the id for existing rows.
 			WebPasswordReset.WebPasswordResetId = dbcommand.Parameters("@ReturnId").Value
@@ -169,7 +180,12 @@ Namespace Model.Providers.Database.Web
 			Dim dbCommand As New SqlCommand("WebPasswordReset_LoadAll", dbConnection)
 			dbCommand.CommandType = CommandType.StoredProcedure
 			dbConnection.Open()
-			Return dbCommand.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return dbCommand.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				dbConnection.Close()
+				Throw
+			End Try
 		End Function
 
 		''' <summary>
@@ -211,7 +227,12 @@ Namespace Model.Providers.Database.Web
 			' No size is given, so the token is sent in full rather than cut to a fixed length.
 			dbCommand.Parameters.Add("@Token", SqlDbType.NVarChar).Value = token
 			dbConnection.Open()
-			Return dbCommand.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return dbCommand.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				dbConnection.Close()
+				Throw
+			End Try
 		End Function
 
 		''' <summary>
