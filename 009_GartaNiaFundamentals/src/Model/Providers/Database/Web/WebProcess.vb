@@ -28,50 +28,56 @@ Public Class WebProcess
 
 #Region "CRUD"
   Public Overrides Sub Delete(webProcessId As Integer)
-    Dim cn As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
-    Dim cm As New SqlClient.SqlCommand("WebProcess_Delete", cn)
-    cm.Parameters.Add("@WebProcessId", SqlDbType.Int).Value = webProcessId
-    cm.CommandType = CommandType.StoredProcedure
-    cn.Open()
-    cm.ExecuteNonQuery()
-    cn.Close()
+    Using cn As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
+      Using cm As New SqlClient.SqlCommand("WebProcess_Delete", cn)
+        cm.Parameters.Add("@WebProcessId", SqlDbType.Int).Value = webProcessId
+        cm.CommandType = CommandType.StoredProcedure
+        cn.Open()
+        cm.ExecuteNonQuery()
+        cn.Close()
+      End Using
+    End Using
   End Sub
 
   Public Overrides Sub DeleteObsoleteWebProcesses()
-    Dim cn As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
-    Dim cm As New SqlClient.SqlCommand("WebProcess_DeleteObsoleteRecords", cn)
-    cm.CommandType = CommandType.StoredProcedure
-    cn.Open()
-    cm.ExecuteNonQuery()
-    cn.Close()
+    Using cn As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
+      Using cm As New SqlClient.SqlCommand("WebProcess_DeleteObsoleteRecords", cn)
+        cm.CommandType = CommandType.StoredProcedure
+        cn.Open()
+        cm.ExecuteNonQuery()
+        cn.Close()
+      End Using
+    End Using
   End Sub
 
   Public Overrides Function Save(webProcess As Model.Web.WebProcess) As Integer
-    Dim cn As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
-    Dim cm As New SqlClient.SqlCommand("WebProcess_Save", cn)
-    With cm.Parameters
-      .Add("@WebProcessId", SqlDbType.Int).Value = webProcess.WebProcessId
-      .Add("@State", SqlDbType.Int).Value = webProcess.State
-      ' Characters XML forbids are stripped so the server can parse the Xml-typed parameter.
-      .Add("@Data", SqlDbType.Xml).Value = StringHelperFunctions.String.RemoveIllegalXMLChars(webProcess.Data)
-      ' A WebProcessId of 0 marks a new record. Creation time and user are set here, and the edit
-      ' fields pass through as given. On update the creation fields keep the object's values, and
-      ' the edit fields get the current UTC time and user.
-      .Add("@Created", SqlDbType.DateTime).Value = If(webProcess.WebProcessId = 0, Date.UtcNow, Functions.DateTime.GetSqlDateOrDBNull(webProcess.Created))
-      .Add("@CreatedBy", SqlDbType.Int).Value = If(webProcess.WebProcessId = 0, DatabaseProvider.UserId, webProcess.CreatedBy)
-      .Add("@LastEdited", SqlDbType.DateTime).Value = If(webProcess.WebProcessId = 0, Functions.DateTime.GetSqlDateOrDBNull(webProcess.LastEdited), Date.UtcNow)
-      .Add("@LastEditedBy", SqlDbType.Int).Value = If(webProcess.WebProcessId = 0, webProcess.LastEditedBy, DatabaseProvider.UserId)
-      ' The procedure's return value carries the record's id, whether new or existing.
-      .Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
-    End With
-    cm.CommandType = CommandType.StoredProcedure
-    cn.Open()
-    cm.ExecuteNonQuery()
-    cn.Close()
-    ' Writing the id back makes a later Save of the same object take the update branch.
-    webProcess.WebProcessId = CInt(cm.Parameters("@ReturnId").Value)
-    cn.Dispose()
-    Return webProcess.WebProcessId
+    Using cn As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
+      Using cm As New SqlClient.SqlCommand("WebProcess_Save", cn)
+        With cm.Parameters
+          .Add("@WebProcessId", SqlDbType.Int).Value = webProcess.WebProcessId
+          .Add("@State", SqlDbType.Int).Value = webProcess.State
+          ' Characters XML forbids are stripped so the server can parse the Xml-typed parameter.
+          .Add("@Data", SqlDbType.Xml).Value = StringHelperFunctions.String.RemoveIllegalXMLChars(webProcess.Data)
+          ' A WebProcessId of 0 marks a new record. Creation time and user are set here, and the edit
+          ' fields pass through as given. On update the creation fields keep the object's values, and
+          ' the edit fields get the current UTC time and user.
+          .Add("@Created", SqlDbType.DateTime).Value = If(webProcess.WebProcessId = 0, Date.UtcNow, Functions.DateTime.GetSqlDateOrDBNull(webProcess.Created))
+          .Add("@CreatedBy", SqlDbType.Int).Value = If(webProcess.WebProcessId = 0, DatabaseProvider.UserId, webProcess.CreatedBy)
+          .Add("@LastEdited", SqlDbType.DateTime).Value = If(webProcess.WebProcessId = 0, Functions.DateTime.GetSqlDateOrDBNull(webProcess.LastEdited), Date.UtcNow)
+          .Add("@LastEditedBy", SqlDbType.Int).Value = If(webProcess.WebProcessId = 0, webProcess.LastEditedBy, DatabaseProvider.UserId)
+          ' The procedure's return value carries the record's id, whether new or existing.
+          .Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
+        End With
+        cm.CommandType = CommandType.StoredProcedure
+        cn.Open()
+        cm.ExecuteNonQuery()
+        cn.Close()
+        ' Writing the id back makes a later Save of the same object take the update branch.
+        webProcess.WebProcessId = CInt(cm.Parameters("@ReturnId").Value)
+        cn.Dispose()
+        Return webProcess.WebProcessId
+      End Using
+    End Using
   End Function
 
   Public Overrides Function LoadById(webProcessId As Integer) As Model.Web.WebProcess
