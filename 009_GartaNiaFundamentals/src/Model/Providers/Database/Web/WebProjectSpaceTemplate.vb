@@ -30,9 +30,11 @@ Namespace Model.Providers.Database.Web
         Public Overrides Function LoadById(webProjectSpaceTemplateId As Integer) As Model.Web.WebProjectSpaceTemplate
             Dim ObjectData As Model.Web.WebProjectSpaceTemplate
             Dim dr As WebProjectSpaceTemplateLoadById = Nothing
+            Dim reader As SqlClient.SqlDataReader = Nothing
 
             Try
-                dr = New WebProjectSpaceTemplateLoadById(WebProjectSpaceTemplateLoadById_DR(webProjectSpaceTemplateId))
+                reader = WebProjectSpaceTemplateLoadById_DR(webProjectSpaceTemplateId)
+                dr = New WebProjectSpaceTemplateLoadById(reader)
                 ' Only the first row is read; any further rows from the procedure are ignored.
                 If dr.Read() Then
                     ObjectData = New Model.Web.WebProjectSpaceTemplate(DatabaseProvider)
@@ -41,6 +43,8 @@ Namespace Model.Providers.Database.Web
             Finally
                 If dr IsNot Nothing Then
                     dr.Close()
+                ElseIf reader IsNot Nothing Then
+                    reader.Close()
                 End If
             End Try
 
@@ -221,8 +225,8 @@ Namespace Model.Providers.Database.Web
         End Class
 
         ''' <summary>
-        ''' Opens a fresh connection on every call. Nothing here closes it; closing the returned
-        ''' reader does.
+        ''' Opens a fresh connection on every call. Only a failed ExecuteReader closes it here;
+        ''' otherwise closing the returned reader does.
         ''' </summary>
         Private Function WebProjectSpaceTemplateLoadById_DR(webProjectSpaceTemplateId As Integer) As SqlClient.SqlDataReader
             Dim cn As SqlClient.SqlConnection = New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
@@ -232,18 +236,25 @@ Namespace Model.Providers.Database.Web
             cmd.Parameters.Add("@WebProjectSpaceTemplateId", SqlDbType.Int).Value = webProjectSpaceTemplateId
 
             cn.Open()
-            ' The connection opened above now belongs to the returned reader and closes only when
-            ' that reader is closed. Every caller must close it, as the Finally blocks in this
-            ' class do.
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            ' Once ExecuteReader succeeds, the connection opened above belongs to the returned
+            ' reader and closes only when that reader is closed. Every caller must close it, as the
+            ' Finally blocks in this class do.
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
 
         Public Overrides Function LoadByCompoundUrl(compoundUrl As String) As Model.Web.WebProjectSpaceTemplate
             Dim ObjectData As Model.Web.WebProjectSpaceTemplate
             Dim dr As WebProjectSpaceTemplateLoadByCompoundUrl = Nothing
+            Dim reader As SqlClient.SqlDataReader = Nothing
 
             Try
-                dr = New WebProjectSpaceTemplateLoadByCompoundUrl(WebProjectSpaceTemplateLoadByCompoundUrl_DR(compoundUrl))
+                reader = WebProjectSpaceTemplateLoadByCompoundUrl_DR(compoundUrl)
+                dr = New WebProjectSpaceTemplateLoadByCompoundUrl(reader)
                 ' As in LoadById, only the first row is used. Nothing is returned when no row
                 ' matches the compound address.
                 If dr.Read() Then
@@ -253,6 +264,8 @@ Namespace Model.Providers.Database.Web
             Finally
                 If dr IsNot Nothing Then
                     dr.Close()
+                ElseIf reader IsNot Nothing Then
+                    reader.Close()
                 End If
             End Try
 
@@ -432,7 +445,12 @@ Namespace Model.Providers.Database.Web
             cn.Open()
             ' Same ownership rule as LoadById: the connection closes when the returned reader is
             ' closed.
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -441,8 +459,10 @@ Namespace Model.Providers.Database.Web
         Public Overrides Function LoadByPageTemplateId(pageTemplateId As Integer) As GartaNiaObjectList(Of Model.Web.WebProjectSpaceTemplate)
             Dim ObjectDataList = New GartaNiaObjectList(Of Model.Web.WebProjectSpaceTemplate)
             Dim dr As WebProjectSpaceTemplateLoadByPageTemplateId = Nothing
+            Dim reader As SqlClient.SqlDataReader = Nothing
             Try
-                dr = New WebProjectSpaceTemplateLoadByPageTemplateId(WebProjectSpaceTemplateLoadByPageTemplateId_DR(pageTemplateId))
+                reader = WebProjectSpaceTemplateLoadByPageTemplateId_DR(pageTemplateId)
+                dr = New WebProjectSpaceTemplateLoadByPageTemplateId(reader)
                 While dr.Read
                     Dim ObjectData As Model.Web.WebProjectSpaceTemplate = Model.Web.WebProjectSpaceTemplate.Create(DatabaseProvider)
                     FillProperties(ObjectData, dr)
@@ -451,6 +471,8 @@ Namespace Model.Providers.Database.Web
             Finally
                 If dr IsNot Nothing Then
                     dr.Close()
+                ElseIf reader IsNot Nothing Then
+                    reader.Close()
                 End If
             End Try
             Return ObjectDataList
@@ -631,7 +653,12 @@ Namespace Model.Providers.Database.Web
             cn.Open()
             ' Same ownership rule as LoadById: the connection closes when the returned reader is
             ' closed.
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -645,9 +672,12 @@ Namespace Model.Providers.Database.Web
             cmd.Parameters.Add("@webProjectSpaceTemplateId", SqlDbType.Int).Value = webProjectSpaceTemplateId
 
             cmd.CommandType = CommandType.StoredProcedure
-            cn.Open()
-            cmd.ExecuteNonQuery()
-            cn.Close()
+            Try
+                cn.Open()
+                cmd.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
         End Sub
 
         ''' <summary>
@@ -702,9 +732,12 @@ Namespace Model.Providers.Database.Web
             End With
 
             cmd.CommandType = CommandType.StoredProcedure
-            cn.Open()
-            cmd.ExecuteNonQuery()
-            cn.Close()
+            Try
+                cn.Open()
+                cmd.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
 
             ' The procedure's RETURN value is taken as the template id and written back onto the
             ' passed object. A template that came in with id 0 therefore carries its new id
@@ -723,8 +756,10 @@ Namespace Model.Providers.Database.Web
         Public Overrides Function LoadAll(Optional loadChildItems As Boolean = False) As GartaNiaObjectList(Of Model.Web.WebProjectSpaceTemplate)
             Dim ObjectDataList = New GartaNiaObjectList(Of Model.Web.WebProjectSpaceTemplate)
             Dim dr As WebProjectSpaceTemplateLoadAll = Nothing
+            Dim reader As SqlClient.SqlDataReader = Nothing
             Try
-                dr = New WebProjectSpaceTemplateLoadAll(WebProjectSpaceTemplateLoadAll_DR(loadChildItems))
+                reader = WebProjectSpaceTemplateLoadAll_DR(loadChildItems)
+                dr = New WebProjectSpaceTemplateLoadAll(reader)
                 While dr.Read
                     Dim ObjectData As Model.Web.WebProjectSpaceTemplate = Model.Web.WebProjectSpaceTemplate.Create(DatabaseProvider)
                     FillProperties(ObjectData, dr)
@@ -733,6 +768,8 @@ Namespace Model.Providers.Database.Web
             Finally
                 If dr IsNot Nothing Then
                     dr.Close()
+                ElseIf reader IsNot Nothing Then
+                    reader.Close()
                 End If
             End Try
             Return ObjectDataList
@@ -911,7 +948,12 @@ Namespace Model.Providers.Database.Web
             cn.Open()
             ' Same ownership rule as LoadById: the connection closes when the returned reader is
             ' closed.
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -921,8 +963,10 @@ Namespace Model.Providers.Database.Web
         Public Overrides Function LoadWebProjectSpaceTemplateById(webProjectSpaceTemplateId As Integer) As GartaNiaObjectList(Of Model.Web.WebProjectSpaceTemplate)
             Dim ObjectDataList = New GartaNiaObjectList(Of Model.Web.WebProjectSpaceTemplate)
             Dim dr As WebProjectSpaceTemplateLoadWebProjectSpaceTemplate = Nothing
+            Dim reader As SqlClient.SqlDataReader = Nothing
             Try
-                dr = New WebProjectSpaceTemplateLoadWebProjectSpaceTemplate(WebProjectSpaceTemplateLoadWebProjectSpaceTemplateById_DR(webProjectSpaceTemplateId))
+                reader = WebProjectSpaceTemplateLoadWebProjectSpaceTemplateById_DR(webProjectSpaceTemplateId)
+                dr = New WebProjectSpaceTemplateLoadWebProjectSpaceTemplate(reader)
                 While dr.Read
                     Dim ObjectData As Model.Web.WebProjectSpaceTemplate = Model.Web.WebProjectSpaceTemplate.Create(DatabaseProvider)
                     FillProperties(ObjectData, dr)
@@ -931,6 +975,8 @@ Namespace Model.Providers.Database.Web
             Finally
                 If dr IsNot Nothing Then
                     dr.Close()
+                ElseIf reader IsNot Nothing Then
+                    reader.Close()
                 End If
             End Try
             Return ObjectDataList
@@ -1107,7 +1153,12 @@ Namespace Model.Providers.Database.Web
             cn.Open()
             ' Same ownership rule as LoadById: the connection closes when the returned reader is
             ' closed.
-            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
