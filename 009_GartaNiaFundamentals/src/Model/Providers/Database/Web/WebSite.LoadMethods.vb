@@ -89,8 +89,18 @@ Namespace Model.Providers.Database.Web
       cm.CommandType = CommandType.StoredProcedure
       cn.Open()
       ' CloseConnection ties the connection's lifetime to the reader. The caller's dr.Close() in
-      ' its Finally block is what releases cn, because nothing else here closes or disposes it.
-      Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+      ' its Finally block is what releases cn once the reader is returned; if execution throws,
+      ' ExecuteReaderOrClose closes cn before the exception propagates.
+      Return ExecuteReaderOrClose(cm)
+    End Function
+
+    Private Function ExecuteReaderOrClose(cm As SqlCommand) As SqlDataReader
+      Try
+        Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        cm.Connection.Close()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
@@ -160,7 +170,7 @@ Namespace Model.Providers.Database.Web
       ' The connection is opened only after the command is fully built, so it stays open no longer
       ' than needed before execution.
       cn.Open()
-      Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+      Return ExecuteReaderOrClose(cm)
     End Function
 
     ''' <summary>
@@ -226,7 +236,7 @@ Namespace Model.Providers.Database.Web
       cm.Parameters.Add("@webSiteLayoutId", SqlDbType.Int).Value = webSiteLayoutId
       cm.CommandType = CommandType.StoredProcedure
       cn.Open()
-      Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+      Return ExecuteReaderOrClose(cm)
     End Function
 
     ''' <summary>
@@ -296,7 +306,7 @@ Namespace Model.Providers.Database.Web
       cm.Parameters.Add("@MasterPageId", SqlDbType.Int).Value = masterPageId
       cm.CommandType = CommandType.StoredProcedure
       cn.Open()
-      Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+      Return ExecuteReaderOrClose(cm)
     End Function
 
 
@@ -366,7 +376,7 @@ Namespace Model.Providers.Database.Web
       cm.Parameters.Add("@UserId", SqlDbType.Int).Value = userId
       cm.CommandType = CommandType.StoredProcedure
       cn.Open()
-      Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+      Return ExecuteReaderOrClose(cm)
     End Function
 
     ''' <summary>
@@ -449,7 +459,7 @@ Namespace Model.Providers.Database.Web
       cm.Parameters.Add("@GroupId", SqlDbType.Int).Value = groupId
       cm.CommandType = CommandType.StoredProcedure
       cn.Open()
-      Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+      Return ExecuteReaderOrClose(cm)
     End Function
 
     ''' <summary>
@@ -514,7 +524,7 @@ Namespace Model.Providers.Database.Web
       cm.Parameters.Add("@WebSiteThemeFontFamilyId", SqlDbType.Int).Value = webSiteThemeFontFamilyId
       cm.CommandType = CommandType.StoredProcedure
       cn.Open()
-      Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+      Return ExecuteReaderOrClose(cm)
     End Function
 
     ''' <summary>
@@ -583,7 +593,7 @@ Namespace Model.Providers.Database.Web
       cm.Parameters.Add("@WebSiteType", SqlDbType.Int).Value = webSiteType
       cm.CommandType = CommandType.StoredProcedure
       cn.Open()
-      Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+      Return ExecuteReaderOrClose(cm)
     End Function
 
     ''' <summary>
