@@ -197,9 +197,12 @@ Namespace Model.Providers.Database.Web
             cmd.Parameters.Add("@userId", SqlDbType.Int).Value = DatabaseProvider.UserId
             cmd.CommandType = CommandType.StoredProcedure
 
-            sqlConn.Open()
-            cmd.ExecuteNonQuery()
-            sqlConn.Close()
+            Try
+                sqlConn.Open()
+                cmd.ExecuteNonQuery()
+            Finally
+                sqlConn.Close()
+            End Try
         End Sub
 
         Public Overrides Sub DeleteDraft(webSiteId As Integer)
@@ -209,9 +212,12 @@ Namespace Model.Providers.Database.Web
             cmd.Parameters.Add("@webSiteId", SqlDbType.Int).Value = webSiteId
             cmd.CommandType = CommandType.StoredProcedure
 
-            sqlConn.Open()
-            cmd.ExecuteNonQuery()
-            sqlConn.Close()
+            Try
+                sqlConn.Open()
+                cmd.ExecuteNonQuery()
+            Finally
+                sqlConn.Close()
+            End Try
         End Sub
 
         Public Overrides Sub PublishDraft(webSiteId As Integer)
@@ -221,9 +227,12 @@ Namespace Model.Providers.Database.Web
             cmd.Parameters.Add("@userId", SqlDbType.Int).Value = DatabaseProvider.UserId
             cmd.CommandType = CommandType.StoredProcedure
 
-            sqlConn.Open()
-            cmd.ExecuteNonQuery()
-            sqlConn.Close()
+            Try
+                sqlConn.Open()
+                cmd.ExecuteNonQuery()
+            Finally
+                sqlConn.Close()
+            End Try
         End Sub
 
         ''' <summary>
