@@ -133,9 +133,11 @@ Namespace Model.Providers.WebService
             ' job of their own.
             If Not job = GartaNia.Fundamentals.Enums.Job.Undefined_Job Then
                 Execute_Job = job
+            Else
+                job = Execute_Job
             End If
 
-            Return Execute_ExecuteWCF(Execute_Job, request, useProxy, responseJob)
+            Return Execute_ExecuteWCF(job, request, useProxy, responseJob)
         End Function
 
         ''' <summary>
@@ -414,14 +416,14 @@ Namespace Model.Providers.WebService
 
             Execute_JobSpecificSection3(t1, t2, freq, serviceTrace)
 
-            ' Caching and cache clearing apply to single jobs only. Both use Execute_Job, so a
-            ' batch run never saves or clears a cached string here.
-            If Not IsBatch AndAlso IsCachedJob(Execute_Job) Then
-                SaveString(Execute_Job, responseString)
+            ' Caching and cache clearing apply to single jobs only, so a batch run never saves or
+            ' clears a cached string here.
+            If Not IsBatch AndAlso IsCachedJob(job) Then
+                SaveString(job, responseString)
             End If
 
-            If Not IsBatch AndAlso IsClearCacheJob(Execute_Job) Then
-                ClearCache(Execute_Job)
+            If Not IsBatch AndAlso IsClearCacheJob(job) Then
+                ClearCache(job)
             End If
 
             Return responseString
@@ -469,19 +471,18 @@ Namespace Model.Providers.WebService
                     .NullValueHandling = NullValueHandling.Ignore,
                     .DefaultValueHandling = DefaultValueHandling.Ignore
                 }
-                ' The request sends Execute_Job, while the timeout above is chosen from the job
-                ' argument. Callers must set Execute_Job first, as Execute_Execute and
-                ' RetryExecute do.
-                responseString = GartaNiaServiceClient.Execute(JsonConvert.SerializeObject(webServiceHeader, jsonSettings), Execute_Job, request, sendTimeOut)
+                ' The request sends the job argument, not the provider's Execute_Job, which another
+                ' thread's call on the same provider may have set meanwhile.
+                responseString = GartaNiaServiceClient.Execute(JsonConvert.SerializeObject(webServiceHeader, jsonSettings), job, request, sendTimeOut)
                 Track("GOT Execute_PerformWCFCall response")
                 ' The job id block is stripped first, then the workflow block and trailer, so
                 ' Execute_JobSpecificSection2 sees the trimmed response. Batch responses skip both
                 ' steps.
-                Execute_CheckRequestAndResponseJobs(Execute_Job, responseString, responseJob, request)
+                Execute_CheckRequestAndResponseJobs(job, responseString, responseJob, request)
                 Track("Execute_CheckRequestAndResponseJobs")
                 Execute_JobForWorkflowToStart(responseString)
                 Track("Execute_JobForWorkflowToStart")
-                Execute_JobSpecificSection2(serviceTrace, responseString, Execute_Job)
+                Execute_JobSpecificSection2(serviceTrace, responseString, job)
                 Track("Execute_JobSpecificSection2")
             End If
         End Function
@@ -536,10 +537,10 @@ Namespace Model.Providers.WebService
                     .NullValueHandling = NullValueHandling.Ignore,
                     .DefaultValueHandling = DefaultValueHandling.Ignore
                 }
-                responseString = GartaNiaCustomServiceClient.ExecuteWithAuthentication(JsonConvert.SerializeObject(webServiceHeader, jsonSettings), Execute_Job, request, sendTimeOut)
-                Execute_CheckRequestAndResponseJobs(Execute_Job, responseString, responseJob, request)
+                responseString = GartaNiaCustomServiceClient.ExecuteWithAuthentication(JsonConvert.SerializeObject(webServiceHeader, jsonSettings), job, request, sendTimeOut)
+                Execute_CheckRequestAndResponseJobs(job, responseString, responseJob, request)
                 Execute_JobForWorkflowToStart(responseString)
-                Execute_JobSpecificSection2(serviceTrace, responseString, Execute_Job)
+                Execute_JobSpecificSection2(serviceTrace, responseString, job)
             End If
         End Function
 #End Region
