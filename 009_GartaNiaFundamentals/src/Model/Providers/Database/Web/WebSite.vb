@@ -102,7 +102,12 @@ Partial Public Class WebSite
         ' CloseConnection ties the connection's life to the reader. The caller must close the
         ' returned reader, as every public loader does in its Finally, or the connection stays
         ' open.
-        Return CM.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return CM.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            CN.Close()
+            Throw
+        End Try
     End Function
 
     Public Overrides Function CreateDraftViaCopy(ByVal sourceWebSiteId As Integer, ByVal fileId As Integer,
@@ -184,7 +189,12 @@ Partial Public Class WebSite
         CM.Parameters.Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.UserId
 
         CN.Open()
-        Return CM.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return CM.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            CN.Close()
+            Throw
+        End Try
     End Function
 
     ''' <summary>
@@ -251,7 +261,12 @@ Partial Public Class WebSite
         CM.Parameters.Add("@webPartDesignId", SqlDbType.Int).Value = webPartDesignId
 
         CN.Open()
-        Return CM.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return CM.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            CN.Close()
+            Throw
+        End Try
     End Function
 
     ''' <summary>
@@ -314,7 +329,12 @@ Partial Public Class WebSite
         CM.Parameters.Add("@webMenuDesignId", SqlDbType.Int).Value = webMenuDesignId
 
         CN.Open()
-        Return CM.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return CM.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            CN.Close()
+            Throw
+        End Try
     End Function
 
     ''' <summary>
@@ -377,7 +397,12 @@ Partial Public Class WebSite
         CM.Parameters.Add("@webSiteZoneTemplateId", SqlDbType.Int).Value = webSiteZoneTemplateId
 
         CN.Open()
-        Return CM.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return CM.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            CN.Close()
+            Throw
+        End Try
     End Function
 
     ''' <summary>
@@ -441,7 +466,12 @@ Partial Public Class WebSite
         CM.Parameters.Add("@webPartContentTemplateId", SqlDbType.Int).Value = webPartContentTemplateId
 
         CN.Open()
-        Return CM.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return CM.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            CN.Close()
+            Throw
+        End Try
     End Function
 
     Public Overrides Sub Delete(ByVal webSiteId As Integer)
@@ -454,9 +484,12 @@ Partial Public Class WebSite
         CM.CommandType = CommandType.StoredProcedure
 
         CN.Open()
-        ' Returns nothing to the caller. Whether a row existed for this id is not reported back.
-        CM.ExecuteNonQuery()
-        CN.Close()
+        Try
+            ' Returns nothing to the caller. Whether a row existed for this id is not reported back.
+            CM.ExecuteNonQuery()
+        Finally
+            CN.Close()
+        End Try
 
     End Sub
 
@@ -517,8 +550,11 @@ Partial Public Class WebSite
         CM.CommandType = CommandType.StoredProcedure
 
         CN.Open()
-        CM.ExecuteNonQuery()
-        CN.Close()
+        Try
+            CM.ExecuteNonQuery()
+        Finally
+            CN.Close()
+        End Try
 
         ' Writes the id back into the passed object, so the caller's instance holds its new id
         ' after an insert. It is read only after ExecuteNonQuery has completed, once the return
@@ -557,7 +593,12 @@ Partial Public Class WebSite
         CM.Parameters.Add("@WebSiteId", SqlDbType.Int).Value = webSiteId
 
         CN.Open()
-        Return CM.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return CM.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            CN.Close()
+            Throw
+        End Try
     End Function
 
     Public Overrides Function LoadByUrl(ByVal url As String) As Model.Web.WebSite
@@ -623,7 +664,12 @@ Partial Public Class WebSite
         CM.Parameters.Add("@Url", SqlDbType.NVarChar, 255).Value = url
 
         CN.Open()
-        Return CM.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return CM.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            CN.Close()
+            Throw
+        End Try
     End Function
 
 #End Region
