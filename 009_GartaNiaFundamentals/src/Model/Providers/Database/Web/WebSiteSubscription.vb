@@ -48,9 +48,12 @@ Public Class WebSiteSubscription
       .Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
     End With
     command.CommandType = CommandType.StoredProcedure
-    connection.Open()
-    command.ExecuteNonQuery()
-    connection.Close()
+    Try
+      connection.Open()
+      command.ExecuteNonQuery()
+    Finally
+      connection.Close()
+    End Try
     ' The procedure's RETURN value is read as the row id and written back into the passed object,
     ' so callers holding that object see the id without using the result. A return-value parameter
     ' is only filled once execution has completed, which is why this read comes after
@@ -112,7 +115,12 @@ Public Class WebSiteSubscription
     ' CloseConnection makes the returned reader own the connection opened above. Closing the
     ' reader closes the connection, so every caller must close the reader, as the Finally blocks
     ' in the Load methods do.
-    Return command.ExecuteReader(CommandBehavior.CloseConnection)
+    Try
+      Return command.ExecuteReader(CommandBehavior.CloseConnection)
+    Catch
+      connection.Close()
+      Throw
+    End Try
   End Function
 
   Private Class WebSiteSubscriptionLoadById
@@ -280,7 +288,12 @@ Public Class WebSiteSubscription
       .Add("@SubscriptionType", SqlDbType.Int).Value = CInt(subscriptionType)
     End With
     connection.Open()
-    Return command.ExecuteReader(CommandBehavior.CloseConnection)
+    Try
+      Return command.ExecuteReader(CommandBehavior.CloseConnection)
+    Catch
+      connection.Close()
+      Throw
+    End Try
   End Function
 
   ''' <summary>
@@ -405,9 +418,12 @@ Public Class WebSiteSubscription
       .Add("@WebSiteSubscriptionId", SqlDbType.Int).Value = webSiteSubscriptionId
     End With
     command.CommandType = CommandType.StoredProcedure
-    connection.Open()
-    command.ExecuteNonQuery()
-    connection.Close()
+    Try
+      connection.Open()
+      command.ExecuteNonQuery()
+    Finally
+      connection.Close()
+    End Try
   End Sub
 
 End Class
