@@ -35,11 +35,13 @@ Namespace Model.Providers.Database.Web
 
 			cmd.CommandType = CommandType.StoredProcedure
 
-			SqlConnection.Open()
+			Try
+				SqlConnection.Open()
 
-			cmd.ExecuteNonQuery()
-
-			SqlConnection.Close()
+				cmd.ExecuteNonQuery()
+			Finally
+				SqlConnection.Close()
+			End Try
 
 			' Reading the return value after Close still works, because the parameter already
 			' holds it. CBool turns any non-zero code into True and zero into False.
@@ -87,7 +89,7 @@ Namespace Model.Providers.Database.Web
 		End Sub
 		''' <summary>
 		''' The caller owns the returned reader and must close it. Its connection is released only
-		''' through that close.
+		''' through that close, or here when the procedure fails to run.
 		''' </summary>
 		Private Function WebSiteThemeLoadById_DR(webSiteThemeId As Integer) As SqlDataReader
 			Dim SqlConnection As New SqlConnection(DatabaseProvider.ConnectionString)
@@ -99,7 +101,12 @@ Namespace Model.Providers.Database.Web
 
 			SqlConnection.Open()
 
-			Return sqlCmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return sqlCmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				SqlConnection.Dispose()
+				Throw
+			End Try
 		End Function
 
 		''' <summary>
@@ -113,11 +120,15 @@ Namespace Model.Providers.Database.Web
 
 			cmd.CommandType = CommandType.StoredProcedure
 
-			SqlConnection.Open()
+			Try
+				SqlConnection.Open()
 
-			cmd.ExecuteNonQuery()
+				cmd.ExecuteNonQuery()
 
-			SqlConnection.Close()
+				SqlConnection.Close()
+			Finally
+				SqlConnection.Dispose()
+			End Try
 
 		End Sub
 		''' <summary>
@@ -147,11 +158,13 @@ Namespace Model.Providers.Database.Web
 
 			cmd.CommandType = CommandType.StoredProcedure
 
-			SqlConnection.Open()
+			Try
+				SqlConnection.Open()
 
-			cmd.ExecuteNonQuery()
-
-			SqlConnection.Close()
+				cmd.ExecuteNonQuery()
+			Finally
+				SqlConnection.Close()
+			End Try
 
 			' Writing the returned id back onto the object lets a second Save of a new theme take
 			' the update branch instead of inserting again.
@@ -207,7 +220,12 @@ Namespace Model.Providers.Database.Web
 
 			SqlConnection.Open()
 
-			Return sqlCmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return sqlCmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				SqlConnection.Dispose()
+				Throw
+			End Try
 		End Function
 
 		''' <summary>
@@ -252,7 +270,12 @@ Namespace Model.Providers.Database.Web
 
 			SqlConnection.Open()
 
-			Return sqlCmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Try
+				Return sqlCmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				SqlConnection.Dispose()
+				Throw
+			End Try
 		End Function
 		''' <summary>
 		''' The wrapper classes resolve column positions by name once in GetOrdinal, and each
