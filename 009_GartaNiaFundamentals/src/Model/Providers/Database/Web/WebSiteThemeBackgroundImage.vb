@@ -81,9 +81,15 @@ Namespace Model.Providers.Database.Web
 
             mySqlConnection.Open()
             ' CommandBehavior.CloseConnection ties the connection's life to the returned reader:
-            ' closing the reader also closes the connection. This method never closes it, so the
-            ' caller must always close the reader, as LoadById does in its Finally block.
-            Return mySqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            ' closing the reader also closes the connection. This method closes it only when the
+            ' procedure fails to run, so the caller must always close the reader, as LoadById does
+            ' in its Finally block.
+            Try
+                Return mySqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                mySqlConnection.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -200,11 +206,13 @@ Namespace Model.Providers.Database.Web
             mySqlCommand.CommandType = CommandType.StoredProcedure
 
             mySqlConnection.Open()
-            ' The affected row count is not checked. Deleting an id that does not exist passes
-            ' without any sign here.
-            mySqlCommand.ExecuteNonQuery()
-
-            mySqlConnection.Close()
+            Try
+                ' The affected row count is not checked. Deleting an id that does not exist passes
+                ' without any sign here.
+                mySqlCommand.ExecuteNonQuery()
+            Finally
+                mySqlConnection.Close()
+            End Try
         End Sub
 
 #End Region
@@ -238,8 +246,11 @@ Namespace Model.Providers.Database.Web
             mySqlCommand.CommandType = CommandType.StoredProcedure
 
             mySqlConnection.Open()
-            mySqlCommand.ExecuteNonQuery()
-            mySqlConnection.Close()
+            Try
+                mySqlCommand.ExecuteNonQuery()
+            Finally
+                mySqlConnection.Close()
+            End Try
 
             ' The return value is filled in once execution completes and stays on the command
             ' after the connection is closed. That is why it can be read here. The id is written
@@ -305,7 +316,12 @@ Namespace Model.Providers.Database.Web
             mySqlConnection.Open()
             ' The reader owns the connection here too. LoadAll closes it through the wrapper in
             ' its Finally block.
-            Return mySqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return mySqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                mySqlConnection.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
@@ -456,7 +472,12 @@ Namespace Model.Providers.Database.Web
             mySqlConnection.Open()
             ' The reader owns the connection here too. LoadByParentId closes it through the
             ' wrapper in its Finally block.
-            Return mySqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return mySqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                mySqlConnection.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
