@@ -42,9 +42,12 @@ Namespace Model.Providers.Database.Web
 
             cmd.CommandType = CommandType.StoredProcedure
 
-            DB.Open()
-            cmd.ExecuteNonQuery()
-            DB.Close()
+            Try
+                DB.Open()
+                cmd.ExecuteNonQuery()
+            Finally
+                DB.Close()
+            End Try
 
             ' The integer return value is converted with CType, so any non-zero value gives True
             ' and 0 gives False. The procedure's return codes and this conversion have to stay in
@@ -160,9 +163,13 @@ Namespace Model.Providers.Database.Web
             cmd.Parameters.Add("@webSiteThemeFontFamilyId", SqlDbType.Int).Value = webSiteThemeFontFamilyId
             cmd.CommandType = CommandType.StoredProcedure
 
-            DB.Open()
-            cmd.ExecuteNonQuery()
-            DB.Close()
+            Try
+                DB.Open()
+                cmd.ExecuteNonQuery()
+            Finally
+                DB.Close()
+                DB.Dispose()
+            End Try
 
         End Sub
 #End Region 'Delete
@@ -198,9 +205,12 @@ Namespace Model.Providers.Database.Web
 
             cmd.CommandType = CommandType.StoredProcedure
 
-            DB.Open()
-            cmd.ExecuteNonQuery()
-            DB.Close()
+            Try
+                DB.Open()
+                cmd.ExecuteNonQuery()
+            Finally
+                DB.Close()
+            End Try
 
             ' The procedure's return value becomes the record's id and is written back into the
             ' passed object. After a first save the object carries the new id, so saving it again
