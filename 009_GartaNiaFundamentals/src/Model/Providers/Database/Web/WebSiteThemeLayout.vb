@@ -38,9 +38,12 @@ Namespace Model.Providers.Database.Web
             ' set or output parameter.
             objCommand.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
             objCommand.CommandType = CommandType.StoredProcedure
-            objConnection.Open()
-            objCommand.ExecuteNonQuery()
-            objConnection.Close()
+            Try
+                objConnection.Open()
+                objCommand.ExecuteNonQuery()
+            Finally
+                objConnection.Close()
+            End Try
             ' Return parameters are filled once ExecuteNonQuery has finished, so reading @ReturnId
             ' after the connection is closed still yields the value.
             Dim ReturnId As Boolean = CType(objCommand.Parameters("@ReturnId").Value, Boolean)
@@ -605,9 +608,12 @@ Namespace Model.Providers.Database.Web
             Dim objCommand As New SqlClient.SqlCommand("WebSiteThemeLayout_Delete", objConnection)
             objCommand.Parameters.Add("@WebSiteThemeLayoutId", SqlDbType.Int).Value = webSiteThemeLayoutId
             objCommand.CommandType = CommandType.StoredProcedure
-            objConnection.Open()
-            objCommand.ExecuteNonQuery()
-            objConnection.Close()
+            Try
+                objConnection.Open()
+                objCommand.ExecuteNonQuery()
+            Finally
+                objConnection.Close()
+            End Try
         End Sub
 
 #End Region
@@ -668,9 +674,12 @@ Namespace Model.Providers.Database.Web
                 .Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
             End With
             objCommand.CommandType = CommandType.StoredProcedure
-            objConnection.Open()
-            objCommand.ExecuteNonQuery()
-            objConnection.Close()
+            Try
+                objConnection.Open()
+                objCommand.ExecuteNonQuery()
+            Finally
+                objConnection.Close()
+            End Try
             ' The id is written back onto the caller's object, so after the first save of a new
             ' layout its id is no longer 0. A second Save then takes the existing-layout branch
             ' for the audit fields.
