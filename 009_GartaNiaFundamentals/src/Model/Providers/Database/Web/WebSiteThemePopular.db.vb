@@ -93,10 +93,15 @@ Public Class WebSiteThemePopular
         comm.Parameters.Add("@webSiteThemePopularId", SqlDbType.Int).Value = webSiteThemePopularId
 
         conn.Open()
-        ' CloseConnection ties the connection to the reader. Neither conn nor comm is closed here,
-        ' and the connection is released only when the caller closes the returned reader, so every
-        ' caller must close it in a Finally as LoadById and LoadAll do.
-        Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+        ' CloseConnection ties the connection to the reader. Once the reader is returned, neither
+        ' conn nor comm is closed here, and the connection is released only when the caller closes
+        ' the returned reader, so every caller must close it in a Finally as LoadById and LoadAll do.
+        Try
+            Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            conn.Close()
+            Throw
+        End Try
     End Function
 
 #End Region
@@ -161,7 +166,12 @@ Public Class WebSiteThemePopular
         comm.CommandType = CommandType.StoredProcedure
 
         conn.Open()
-        Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return comm.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            conn.Close()
+            Throw
+        End Try
     End Function
 
 #End Region
@@ -177,8 +187,11 @@ Public Class WebSiteThemePopular
         comm.CommandType = CommandType.StoredProcedure
 
         conn.Open()
-        comm.ExecuteNonQuery()
-        conn.Close()
+        Try
+            comm.ExecuteNonQuery()
+        Finally
+            conn.Close()
+        End Try
 
     End Sub
 #End Region
@@ -230,8 +243,11 @@ Public Class WebSiteThemePopular
 
         conn.Open()
 
-        comm.ExecuteNonQuery()
-        conn.Close()
+        Try
+            comm.ExecuteNonQuery()
+        Finally
+            conn.Close()
+        End Try
         ' Return values are filled in only after the command has finished, which is why this read
         ' comes after ExecuteNonQuery. The object passed in is changed in place, so a new theme
         ' carries its database id after this line.
