@@ -158,9 +158,12 @@ Public Class WebSiteZoneTemplate
         myCommand.Parameters.Add("@WebSiteZoneTemplateId", System.Data.SqlDbType.Int).Value = webSiteZoneTemplateId
         myCommand.CommandType = System.Data.CommandType.StoredProcedure
 
-        myConnection.Open()
-        myCommand.ExecuteNonQuery()
-        myConnection.Close()
+        Try
+            myConnection.Open()
+            myCommand.ExecuteNonQuery()
+        Finally
+            myConnection.Close()
+        End Try
     End Sub
 
     ''' <summary>
@@ -199,9 +202,12 @@ Public Class WebSiteZoneTemplate
         myCommand.CommandType = System.Data.CommandType.StoredProcedure
 
         'Execute the Command
-        myConnection.Open()
-        myCommand.ExecuteNonQuery()
-        myConnection.Close()
+        Try
+            myConnection.Open()
+            myCommand.ExecuteNonQuery()
+        Finally
+            myConnection.Close()
+        End Try
 
         ' The procedure's return value becomes the id. It is written back onto the object, so a
         ' template saved with id 0 carries its new id afterwards. It can only be read once
@@ -231,9 +237,12 @@ Public Class WebSiteZoneTemplate
         myCommand.CommandType = System.Data.CommandType.StoredProcedure
 
         'Execute the Command
-        myConnection.Open()
-        myCommand.ExecuteNonQuery()
-        myConnection.Close()
+        Try
+            myConnection.Open()
+            myCommand.ExecuteNonQuery()
+        Finally
+            myConnection.Close()
+        End Try
 
         ' CType turns any non-zero return value into True and zero into False. What True means is
         ' decided by WebSiteZoneTemplate_CheckName.
