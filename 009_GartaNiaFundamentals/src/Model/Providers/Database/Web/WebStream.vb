@@ -28,8 +28,11 @@ Public Class WebStream
         myCommand.CommandType = System.Data.CommandType.StoredProcedure
 
         myConnection.Open()
-        myCommand.ExecuteNonQuery()
-        myConnection.Close()
+        Try
+            myCommand.ExecuteNonQuery()
+        Finally
+            myConnection.Close()
+        End Try
     End Sub
 
     ''' <summary>
@@ -43,8 +46,11 @@ Public Class WebStream
         myCommand.CommandType = System.Data.CommandType.StoredProcedure
 
         myConnection.Open()
-        myCommand.ExecuteNonQuery()
-        myConnection.Close()
+        Try
+            myCommand.ExecuteNonQuery()
+        Finally
+            myConnection.Close()
+        End Try
     End Sub
 
     ''' <summary>
@@ -69,9 +75,12 @@ Public Class WebStream
         myCommand.CommandType = System.Data.CommandType.StoredProcedure
 
         'Execute the Command
-        myConnection.Open()
-        myCommand.ExecuteNonQuery()
-        myConnection.Close()
+        Try
+            myConnection.Open()
+            myCommand.ExecuteNonQuery()
+        Finally
+            myConnection.Close()
+        End Try
 
         ' The procedure's return value becomes the id and is written back onto the object, so a
         ' newly saved stream carries its id afterwards.
@@ -260,7 +269,12 @@ Public Class WebStream
 
         'Execute the Command
         myConnection.Open()
-        Return myCommand.ExecuteReader(System.Data.CommandBehavior.CloseConnection)
+        Try
+            Return myCommand.ExecuteReader(System.Data.CommandBehavior.CloseConnection)
+        Catch
+            myConnection.Close()
+            Throw
+        End Try
     End Function
 
     ''' <summary>
@@ -275,7 +289,12 @@ Public Class WebStream
         myCommand.CommandType = System.Data.CommandType.StoredProcedure
         'Execute the Command
         myConnection.Open()
-        Return myCommand.ExecuteReader(System.Data.CommandBehavior.CloseConnection)
+        Try
+            Return myCommand.ExecuteReader(System.Data.CommandBehavior.CloseConnection)
+        Catch
+            myConnection.Close()
+            Throw
+        End Try
     End Function
 End Class
 End Namespace
