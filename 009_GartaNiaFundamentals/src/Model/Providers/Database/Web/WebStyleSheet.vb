@@ -70,9 +70,12 @@ Namespace Model.Providers.Database.Web
       Dim cm As New SqlClient.SqlCommand("WebStyleSheet_Delete", cn)
       cm.Parameters.Add("@WebStyleSheetId", SqlDbType.Int).Value = WebStyleSheetId
       cm.CommandType = CommandType.StoredProcedure
-      cn.Open()
-      cm.ExecuteNonQuery()
-      cn.Close()
+      Try
+        cn.Open()
+        cm.ExecuteNonQuery()
+      Finally
+        cn.Close()
+      End Try
     End Sub
 
     Public Overrides Function Save(WebStyleSheet As Model.Web.WebStyleSheet, skipLastEdited As Boolean) As Integer
@@ -113,9 +116,12 @@ Namespace Model.Providers.Database.Web
       End With
 
       cm.CommandType = CommandType.StoredProcedure
-      cn.Open()
-      cm.ExecuteNonQuery()
-      cn.Close()
+      Try
+        cn.Open()
+        cm.ExecuteNonQuery()
+      Finally
+        cn.Close()
+      End Try
 
       ' This writes the id back onto the caller's object, so a saved new sheet no longer has id 0.
       ' A second Save of the same object then takes the existing-sheet branch.
