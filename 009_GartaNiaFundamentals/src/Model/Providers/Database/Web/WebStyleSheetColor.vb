@@ -82,10 +82,15 @@ Public Class WebStyleSheetColor
 
         cn.Open()
 
-        ' CloseConnection ties the connection's lifetime to the reader. Nothing else closes this
-        ' connection, so every caller must close the returned reader, as LoadById does in its
-        ' Finally block.
-        Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+        ' CloseConnection ties the connection's lifetime to the reader. Once the reader is returned,
+        ' nothing else closes this connection, so every caller must close the returned reader, as
+        ' LoadById does in its Finally block.
+        Try
+            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            cn.Close()
+            Throw
+        End Try
     End Function
 
     ''' <summary>
@@ -226,8 +231,11 @@ Public Class WebStyleSheetColor
         cm.CommandType = CommandType.StoredProcedure
 
         cn.Open()
-        cm.ExecuteNonQuery()
-        cn.Close()
+        Try
+            cm.ExecuteNonQuery()
+        Finally
+            cn.Close()
+        End Try
     End Sub
 #End Region
 
@@ -269,8 +277,11 @@ Public Class WebStyleSheetColor
         cm.CommandType = CommandType.StoredProcedure
 
         cn.Open()
-        cm.ExecuteNonQuery()
-        cn.Close()
+        Try
+            cm.ExecuteNonQuery()
+        Finally
+            cn.Close()
+        End Try
         ' The id is copied back into the passed object. A new object then carries its database id,
         ' and a second Save of it updates the row instead of inserting again.
         webStyleSheetColor.WebStyleSheetColorId = CInt(cm.Parameters.Item("@ReturnId").Value)
@@ -341,7 +352,12 @@ Public Class WebStyleSheetColor
 
         ' Same rule as the LoadById reader: closing the returned reader is the only thing that
         ' closes this connection.
-        Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            cn.Close()
+            Throw
+        End Try
     End Function
 
     ''' <summary>
