@@ -113,10 +113,15 @@ Namespace Model.Providers.Database.Web
       Command.CommandType = CommandType.StoredProcedure
       Command.Parameters.Add("@WebStyleSheetItemId", SqlDbType.Int).Value = webStyleSheetItemId
       Connection.Open()
-      ' CloseConnection ties the connection's lifetime to the reader. The connection is never
-      ' closed here; it is released only when the reader is closed, so every caller must close the
-      ' wrapper.
-      Return Command.ExecuteReader(CommandBehavior.CloseConnection)
+      ' CloseConnection ties the connection's lifetime to the reader. The connection is closed
+      ' here only if ExecuteReader fails; otherwise it is released only when the reader is closed,
+      ' so every caller must close the wrapper.
+      Try
+        Return Command.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        Connection.Close()
+        Throw
+      End Try
     End Function
 #End Region
 
@@ -132,10 +137,13 @@ Namespace Model.Providers.Database.Web
       ' when the command runs.
       Command.Parameters.Add("@WebStyleSheetItemId", SqlDbType.Int).Value = webStyleSheetItemId
       Command.CommandType = CommandType.StoredProcedure
-      Connection.Open()
-      Command.ExecuteNonQuery()
-      ' Close is reached only when ExecuteNonQuery succeeds.
-      Connection.Close()
+      Try
+        Connection.Open()
+        Command.ExecuteNonQuery()
+      Finally
+        ' Close is reached whether or not ExecuteNonQuery succeeds.
+        Connection.Close()
+      End Try
     End Sub
 #End Region
 
@@ -213,11 +221,14 @@ Namespace Model.Providers.Database.Web
       ' Without StoredProcedure, the name would be sent as command text and the parameters would
       ' not bind to the procedure's arguments.
       Command.CommandType = CommandType.StoredProcedure
-      Connection.Open()
-      Command.ExecuteNonQuery()
-      ' The command stays usable after Close, and its return-value parameter keeps the value
-      ' already received.
-      Connection.Close()
+      Try
+        Connection.Open()
+        Command.ExecuteNonQuery()
+      Finally
+        ' The command stays usable after Close, and its return-value parameter keeps the value
+        ' already received.
+        Connection.Close()
+      End Try
       ' The return value is only filled in once the command has finished, so it is read after
       ' ExecuteNonQuery. It is written back onto the object, so a second Save on the same object
       ' takes the update branch instead of inserting again.
@@ -316,7 +327,12 @@ Namespace Model.Providers.Database.Web
       Command.CommandType = CommandType.StoredProcedure
       Command.Parameters.Add("@WebStyleSheetId", SqlDbType.Int).Value = webStyleSheetId
       Connection.Open()
-      Return Command.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return Command.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        Connection.Close()
+        Throw
+      End Try
     End Function
 #End Region
 
@@ -411,7 +427,7 @@ Namespace Model.Providers.Database.Web
         _TextShadowVShadow = GartaNiaDB.SQLDataReader.GetOrdinal("TextShadowVShadow")
         _TextShadowBlur = GartaNiaDB.SQLDataReader.GetOrdinal("TextShadowBlur")
         _TextShadowColorId = GartaNiaDB.SQLDataReader.GetOrdinal("TextShadowColorId")
-        _TextShadowColorVariant = GartaNiaDB.SQLDataReader.GetOrdinal("TxtShadowColorVariant")
+        _TextShadowColorVariant = GartaNiaDB.SQLDataReader.GetOrdinal("TextShadowColorVariant")
         _LineHeight = GartaNiaDB.SQLDataReader.GetOrdinal("LineHeight")
         _CustomLineHeight = GartaNiaDB.SQLDataReader.GetOrdinal("CustomLineHeight")
         _TopMargin = GartaNiaDB.SQLDataReader.GetOrdinal("TopMargin")
