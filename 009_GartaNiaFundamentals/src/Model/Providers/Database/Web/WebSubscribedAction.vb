@@ -47,11 +47,14 @@ Public Class WebSubscribedAction
             .Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
         End With
         command.CommandType = CommandType.StoredProcedure
-        connection.Open()
-        command.ExecuteNonQuery()
-        connection.Close()
+        Try
+            connection.Open()
+            command.ExecuteNonQuery()
+        Finally
+            connection.Close()
+            connection.Dispose()
+        End Try
         WebSubscribedAction.SubscribedActionId = CInt(command.Parameters("@ReturnId").Value)
-        connection.Dispose()
         Return WebSubscribedAction.SubscribedActionId
 
     End Function
@@ -364,9 +367,12 @@ Public Class WebSubscribedAction
         Dim command As New SqlCommand("WebSubscribedAction_Delete", connection)
         command.Parameters.Add("@SubscribedActionId", SqlDbType.Int).Value = subscribedActionId
         command.CommandType = CommandType.StoredProcedure
-        connection.Open()
-        command.ExecuteNonQuery()
-        connection.Close()
+        Try
+            connection.Open()
+            command.ExecuteNonQuery()
+        Finally
+            connection.Close()
+        End Try
 
     End Sub
 
