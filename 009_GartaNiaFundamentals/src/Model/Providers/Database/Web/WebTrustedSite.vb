@@ -22,32 +22,34 @@ Public Class WebTrustedSite
     ''' gives False.
     ''' </summary>
     Public Overrides Function CheckUrl(ByVal Id As Integer, ByVal url As String) As Boolean
-        Dim connection As New SqlConnection(DatabaseProvider.ConnectionString)
-        Dim command As New SqlCommand("WebTrustedSite_CheckUrl", connection)
-        command.Parameters.Add("@WebTrustedSiteId", SqlDbType.Int).Value = Id
-        ' With a fixed size of 200, SqlParameter truncates longer strings before sending. For
-        ' example, a 250-character url is checked on its first 200 characters only.
-        command.Parameters.Add("@url", SqlDbType.NVarChar, 200).Value = url
-        command.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
-        command.CommandType = CommandType.StoredProcedure
-        connection.Open()
-        command.ExecuteNonQuery()
-        connection.Close()
-        ' Assigning to the function name sets the return value, and the Dispose that follows still
-        ' runs.
-        CheckUrl = CBool(command.Parameters("@ReturnId").Value)
-        connection.Dispose()
+        Using connection As New SqlConnection(DatabaseProvider.ConnectionString)
+            Dim command As New SqlCommand("WebTrustedSite_CheckUrl", connection)
+            command.Parameters.Add("@WebTrustedSiteId", SqlDbType.Int).Value = Id
+            ' With a fixed size of 200, SqlParameter truncates longer strings before sending. For
+            ' example, a 250-character url is checked on its first 200 characters only.
+            command.Parameters.Add("@url", SqlDbType.NVarChar, 200).Value = url
+            command.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
+            command.CommandType = CommandType.StoredProcedure
+            connection.Open()
+            command.ExecuteNonQuery()
+            connection.Close()
+            ' Assigning to the function name sets the return value, and the Dispose that follows still
+            ' runs.
+            CheckUrl = CBool(command.Parameters("@ReturnId").Value)
+            connection.Dispose()
+        End Using
 
     End Function
     Public Overrides Sub Delete(ByVal WebTrustedSiteId As Integer)
 
-        Dim connection As New SqlConnection(DatabaseProvider.ConnectionString)
-        Dim command As New SqlCommand("WebTrustedSite_Delete", connection)
-        command.Parameters.Add("@WebTrustedSiteId", SqlDbType.Int).Value = WebTrustedSiteId
-        command.CommandType = CommandType.StoredProcedure
-        connection.Open()
-        command.ExecuteNonQuery()
-        connection.Close()
+        Using connection As New SqlConnection(DatabaseProvider.ConnectionString)
+            Dim command As New SqlCommand("WebTrustedSite_Delete", connection)
+            command.Parameters.Add("@WebTrustedSiteId", SqlDbType.Int).Value = WebTrustedSiteId
+            command.CommandType = CommandType.StoredProcedure
+            connection.Open()
+            command.ExecuteNonQuery()
+            connection.Close()
+        End Using
 
     End Sub
     ''' <summary>
@@ -57,31 +59,32 @@ Public Class WebTrustedSite
     ''' </summary>
     Public Overrides Function Save(ByVal WebTrustedSite As Fundamentals.Model.Web.WebTrustedSite) As Integer
 
-        Dim connection As New SqlConnection(DatabaseProvider.ConnectionString)
-        Dim command As New SqlCommand("WebTrustedSite_Save", connection)
-        With command.Parameters
-            .Add("@WebTrustedSiteId", SqlDbType.Int).Value = WebTrustedSite.WebTrustedSiteId
-            ' No size is given here, so the size is taken from the value and Save sends the full
-            ' url, unlike CheckUrl.
-            .Add("@Url", SqlDbType.NVarChar).Value = WebTrustedSite.Url
-            ' Date.UtcNow is boxed to Object so both branches of If share one type. Timestamps
-            ' written here are UTC.
-            .Add("@Created", SqlDbType.DateTime).Value = If(WebTrustedSite.WebTrustedSiteId = 0, CType(Date.UtcNow, Object), Fundamentals.Functions.DateTime.GetSqlDateOrDBNull(WebTrustedSite.Created))
-            .Add("@CreatedBy", SqlDbType.Int).Value = If(WebTrustedSite.WebTrustedSiteId = 0, DatabaseProvider.UserId, WebTrustedSite.CreatedBy)
-            ' On insert, the object's own LastEdited values are passed through rather than
-            ' stamped.
-            .Add("@LastEdited", SqlDbType.DateTime).Value = If(WebTrustedSite.WebTrustedSiteId = 0, Fundamentals.Functions.DateTime.GetSqlDateOrDBNull(WebTrustedSite.LastEdited), CType(Date.UtcNow, Object))
-            .Add("@LastEditedBy", SqlDbType.Int).Value = If(WebTrustedSite.WebTrustedSiteId = 0, WebTrustedSite.LastEditedBy, DatabaseProvider.UserId)
-            .Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
-        End With
-        command.CommandType = CommandType.StoredProcedure
-        connection.Open()
-        command.ExecuteNonQuery()
-        connection.Close()
-        ' The procedure's RETURN value becomes the id and is written back onto the passed object.
-        WebTrustedSite.WebTrustedSiteId = CInt(command.Parameters("@ReturnId").Value)
-        connection.Dispose()
-        Return WebTrustedSite.WebTrustedSiteId
+        Using connection As New SqlConnection(DatabaseProvider.ConnectionString)
+            Dim command As New SqlCommand("WebTrustedSite_Save", connection)
+            With command.Parameters
+                .Add("@WebTrustedSiteId", SqlDbType.Int).Value = WebTrustedSite.WebTrustedSiteId
+                ' No size is given here, so the size is taken from the value and Save sends the full
+                ' url, unlike CheckUrl.
+                .Add("@Url", SqlDbType.NVarChar).Value = WebTrustedSite.Url
+                ' Date.UtcNow is boxed to Object so both branches of If share one type. Timestamps
+                ' written here are UTC.
+                .Add("@Created", SqlDbType.DateTime).Value = If(WebTrustedSite.WebTrustedSiteId = 0, CType(Date.UtcNow, Object), Fundamentals.Functions.DateTime.GetSqlDateOrDBNull(WebTrustedSite.Created))
+                .Add("@CreatedBy", SqlDbType.Int).Value = If(WebTrustedSite.WebTrustedSiteId = 0, DatabaseProvider.UserId, WebTrustedSite.CreatedBy)
+                ' On insert, the object's own LastEdited values are passed through rather than
+                ' stamped.
+                .Add("@LastEdited", SqlDbType.DateTime).Value = If(WebTrustedSite.WebTrustedSiteId = 0, Fundamentals.Functions.DateTime.GetSqlDateOrDBNull(WebTrustedSite.LastEdited), CType(Date.UtcNow, Object))
+                .Add("@LastEditedBy", SqlDbType.Int).Value = If(WebTrustedSite.WebTrustedSiteId = 0, WebTrustedSite.LastEditedBy, DatabaseProvider.UserId)
+                .Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
+            End With
+            command.CommandType = CommandType.StoredProcedure
+            connection.Open()
+            command.ExecuteNonQuery()
+            connection.Close()
+            ' The procedure's RETURN value becomes the id and is written back onto the passed object.
+            WebTrustedSite.WebTrustedSiteId = CInt(command.Parameters("@ReturnId").Value)
+            connection.Dispose()
+            Return WebTrustedSite.WebTrustedSiteId
+        End Using
 
     End Function
     ''' <summary>
