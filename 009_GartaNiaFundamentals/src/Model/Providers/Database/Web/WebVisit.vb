@@ -24,29 +24,30 @@ Public Class WebVisit
     ''' into webVisit.WebVisitId.
     ''' </summary>
     Public Overrides Function Save(webVisit As GartaNia.Fundamentals.Model.Web.WebVisit) As Integer
-        Dim sqlConnection As New SqlConnection(DatabaseProvider.ConnectionString)
-        Dim sqlCommand As New SqlCommand("WebVisit_Save", sqlConnection)
-        With sqlCommand.Parameters
-            .Add("@WebVisitId", SqlDbType.Int).Value = webVisit.WebVisitId
-            ' The user comes from the provider and not from webVisit.UserId, so a visit is always
-            ' saved for the current provider user.
-            .Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.UserId
-            .Add("@RecordId", SqlDbType.Int).Value = webVisit.RecordId
-            .Add("@TableId", SqlDbType.Int).Value = webVisit.TableId
-            .Add("@LastReadVersionId", SqlDbType.Int).Value = webVisit.LastReadVersionId
-            ' The stored procedure's RETURN value holds the visit id. It is filled in only after
-            ' the command has run.
-            .Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
-        End With
-        sqlCommand.CommandType = CommandType.StoredProcedure
-        sqlConnection.Open()
-        sqlCommand.ExecuteNonQuery()
-        sqlConnection.Close()
-        ' The value stays on the parameter after the connection is closed, so it can be read here.
-        ' A procedure that returns nothing leaves it unset.
-        webVisit.WebVisitId = sqlCommand.Parameters("@ReturnId").Value
-        sqlConnection.Dispose()
-        Return webVisit.WebVisitId
+        Using sqlConnection As New SqlConnection(DatabaseProvider.ConnectionString)
+            Dim sqlCommand As New SqlCommand("WebVisit_Save", sqlConnection)
+            With sqlCommand.Parameters
+                .Add("@WebVisitId", SqlDbType.Int).Value = webVisit.WebVisitId
+                ' The user comes from the provider and not from webVisit.UserId, so a visit is always
+                ' saved for the current provider user.
+                .Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.UserId
+                .Add("@RecordId", SqlDbType.Int).Value = webVisit.RecordId
+                .Add("@TableId", SqlDbType.Int).Value = webVisit.TableId
+                .Add("@LastReadVersionId", SqlDbType.Int).Value = webVisit.LastReadVersionId
+                ' The stored procedure's RETURN value holds the visit id. It is filled in only after
+                ' the command has run.
+                .Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
+            End With
+            sqlCommand.CommandType = CommandType.StoredProcedure
+            sqlConnection.Open()
+            sqlCommand.ExecuteNonQuery()
+            sqlConnection.Close()
+            ' The value stays on the parameter after the connection is closed, so it can be read here.
+            ' A procedure that returns nothing leaves it unset.
+            webVisit.WebVisitId = sqlCommand.Parameters("@ReturnId").Value
+            sqlConnection.Dispose()
+            Return webVisit.WebVisitId
+        End Using
     End Function
 
     ''' <summary>
@@ -54,19 +55,20 @@ Public Class WebVisit
     ''' move the last read version forward.
     ''' </summary>
     Public Overrides Sub Visit(tableId As Enums.TableId, recordId As Integer, updateLastReadVersionId As Boolean)
-        Dim sqlConnection As New SqlConnection(DatabaseProvider.ConnectionString)
-        Dim sqlCommand As New SqlCommand("WebVisit_Visit", sqlConnection)
-        With sqlCommand.Parameters
-            .Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.UserId
-            .Add("@RecordId", SqlDbType.Int).Value = recordId
-            .Add("@TableId", SqlDbType.Int).Value = tableId
-            .Add("@UpdateLastReadVersionId", SqlDbType.Bit).Value = updateLastReadVersionId
-        End With
-        sqlCommand.CommandType = CommandType.StoredProcedure
-        sqlConnection.Open()
-        sqlCommand.ExecuteNonQuery()
-        sqlConnection.Close()
-        sqlConnection.Dispose()
+        Using sqlConnection As New SqlConnection(DatabaseProvider.ConnectionString)
+            Dim sqlCommand As New SqlCommand("WebVisit_Visit", sqlConnection)
+            With sqlCommand.Parameters
+                .Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.UserId
+                .Add("@RecordId", SqlDbType.Int).Value = recordId
+                .Add("@TableId", SqlDbType.Int).Value = tableId
+                .Add("@UpdateLastReadVersionId", SqlDbType.Bit).Value = updateLastReadVersionId
+            End With
+            sqlCommand.CommandType = CommandType.StoredProcedure
+            sqlConnection.Open()
+            sqlCommand.ExecuteNonQuery()
+            sqlConnection.Close()
+            sqlConnection.Dispose()
+        End Using
     End Sub
 
     ''' <summary>
@@ -159,15 +161,16 @@ Public Class WebVisit
     End Function
 
     Public Overrides Sub Delete(webVisitId As Integer)
-        Dim sqlConnection As New SqlConnection(DatabaseProvider.ConnectionString)
-        Dim sqlCommand As New SqlCommand("WebVisit_Delete", sqlConnection)
-        With sqlCommand.Parameters
-            .Add("@WebVisitId", SqlDbType.Int).Value = webVisitId
-        End With
-        sqlCommand.CommandType = CommandType.StoredProcedure
-        sqlConnection.Open()
-        sqlCommand.ExecuteNonQuery()
-        sqlConnection.Close()
+        Using sqlConnection As New SqlConnection(DatabaseProvider.ConnectionString)
+            Dim sqlCommand As New SqlCommand("WebVisit_Delete", sqlConnection)
+            With sqlCommand.Parameters
+                .Add("@WebVisitId", SqlDbType.Int).Value = webVisitId
+            End With
+            sqlCommand.CommandType = CommandType.StoredProcedure
+            sqlConnection.Open()
+            sqlCommand.ExecuteNonQuery()
+            sqlConnection.Close()
+        End Using
     End Sub
      
     ''' <summary>
