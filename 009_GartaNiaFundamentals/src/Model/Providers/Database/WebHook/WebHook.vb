@@ -227,8 +227,8 @@ Namespace Model.Providers.Database.WebHook
       Dim coll As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.WebHook.WebHook)
       Dim dr As SqlDataReader = Nothing
       Dim webhookDR As WebHookLoadByTableIdListIDs = Nothing
-      ' Any error is caught and dropped, so the caller gets the rows added before the failure, or
-      ' an empty list, and never an exception.
+      ' Any error propagates to the caller, so a partial or empty list is never returned in place
+      ' of a failure.
       Try
         dr = WebHookLoadByTableIdListIDs_DR(idList, tableId)
 
@@ -248,8 +248,6 @@ Namespace Model.Providers.Database.WebHook
           coll.Add(objectData)
         End While
 
-      Catch ex As Exception
-        ' Ignore
       Finally
         ' When the early return fires, the wrapper was never built, so the raw reader is closed
         ' here instead. Closing either one also closes the connection, because the reader was
