@@ -160,7 +160,13 @@ Public Class WebHookEvent
     cm.Parameters.Add("@EventStartId", SqlDbType.Int).Value = webhookEventStartId
     cm.Parameters.Add("@EventsCount", SqlDbType.Int).Direction = ParameterDirection.Output
     cn.Open()
-    Dim returnValue = cm.ExecuteReader(CommandBehavior.CloseConnection)
+    Dim returnValue As SqlDataReader
+    Try
+      returnValue = cm.ExecuteReader(CommandBehavior.CloseConnection)
+    Catch
+      cn.Dispose()
+      Throw
+    End Try
     ' Assigned only after ExecuteReader succeeds. If it throws, the exception propagates and the
     ' caller never reads the count.
     executedCommand = cm
@@ -341,7 +347,12 @@ Public Class WebHookEvent
     Dim cm As New SqlCommand("WebHookEvent_LoadAllPending", cn)
     cm.CommandType = CommandType.StoredProcedure
     cn.Open()
-    Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+    Try
+      Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+    Catch
+      cn.Dispose()
+      Throw
+    End Try
   End Function
 
   Private Sub FillProperties(ByVal objectData As GartaNia.Fundamentals.Model.WebHook.WebHookEvent, ByVal dr As WebHookEventLoadAllPending)
