@@ -36,8 +36,11 @@ Namespace Model.Providers.Database
       objCommand.Parameters.Add("@WebServerId", SqlDbType.Int).Value = webServerId
       objCommand.CommandType = CommandType.StoredProcedure
       objConnection.Open()
-      objCommand.ExecuteNonQuery()
-      objConnection.Close()
+      Try
+        objCommand.ExecuteNonQuery()
+      Finally
+        objConnection.Close()
+      End Try
     End Sub
 
     ''' <summary>
@@ -157,8 +160,11 @@ Namespace Model.Providers.Database
       objCommand.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
       objCommand.CommandType = CommandType.StoredProcedure
       objDB.Open()
-      objCommand.ExecuteNonQuery()
-      objDB.Close()
+      Try
+        objCommand.ExecuteNonQuery()
+      Finally
+        objDB.Close()
+      End Try
 
       ' ExecuteNonQuery fills in return values, so reading after Close still works. CType maps 0
       ' to False and any other integer to True.
