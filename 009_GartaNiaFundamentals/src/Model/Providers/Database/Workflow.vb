@@ -40,9 +40,12 @@ Namespace Model.Providers.Database
       Dim Command As New SqlCommand("Workflow_Delete", Connection)
       Command.Parameters.Add("@Id", SqlDbType.Int).Value = workflowId
       Command.CommandType = CommandType.StoredProcedure
-      Connection.Open()
-      Command.ExecuteNonQuery()
-      Connection.Close()
+      Try
+        Connection.Open()
+        Command.ExecuteNonQuery()
+      Finally
+        Connection.Close()
+      End Try
     End Sub
 
     ''' <summary>
@@ -56,9 +59,12 @@ Namespace Model.Providers.Database
       ' SQL Server does not bind a return value by name.
       Command.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
       Command.CommandType = CommandType.StoredProcedure
-      Connection.Open()
-      Command.ExecuteNonQuery()
-      Connection.Close()
+      Try
+        Connection.Open()
+        Command.ExecuteNonQuery()
+      Finally
+        Connection.Close()
+      End Try
       ' The procedure's return code is an Integer and is converted implicitly to Boolean here. 0
       ' becomes False, and any other value, for example 1 or -1, becomes True. The return value is
       ' only filled in once ExecuteNonQuery has completed, so this read has to stay after the
@@ -309,11 +315,14 @@ Namespace Model.Providers.Database
         .Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
       End With
       Command.CommandType = CommandType.StoredProcedure
-      Connection.Open()
-      Command.ExecuteNonQuery()
-      ' Closing before reading @ReturnId still works. Once ExecuteNonQuery returns, the return
-      ' value is held on the SqlParameter, not on the connection.
-      Connection.Close()
+      Try
+        Connection.Open()
+        Command.ExecuteNonQuery()
+      Finally
+        ' Closing before reading @ReturnId still works. Once ExecuteNonQuery returns, the return
+        ' value is held on the SqlParameter, not on the connection.
+        Connection.Close()
+      End Try
       ' The procedure's return value overwrites the caller's WorkflowId. The passed object is
       ' therefore changed in place, and the method's result always equals workflow.WorkflowId
       ' afterwards. Whatever the procedure returns, including 0, becomes the object's id.
@@ -338,10 +347,13 @@ Namespace Model.Providers.Database
       ' be Nothing, because Select throws ArgumentNullException on a null source.
       rolesParameter.Value = String.Join(",", ids.Select(Function(id) id.ToString()).ToArray())
       Command.CommandType = CommandType.StoredProcedure
-      Connection.Open()
-      Command.ExecuteNonQuery()
-      Connection.Close()
-      Connection.Dispose()
+      Try
+        Connection.Open()
+        Command.ExecuteNonQuery()
+      Finally
+        Connection.Close()
+        Connection.Dispose()
+      End Try
     End Sub
 
     ''' <summary>
@@ -357,9 +369,12 @@ Namespace Model.Providers.Database
         .Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
       End With
       Command.CommandType = CommandType.StoredProcedure
-      Connection.Open()
-      Command.ExecuteNonQuery()
-      Connection.Close()
+      Try
+        Connection.Open()
+        Command.ExecuteNonQuery()
+      Finally
+        Connection.Close()
+      End Try
       Dim newWorkflowId As Integer = Command.Parameters("@ReturnId").Value
       ' The copy is re-read through LoadById with loadExtendedData False, so the returned object
       ' carries only the non-extended data. If the returned id matches no row, LoadById yields
@@ -402,9 +417,12 @@ Namespace Model.Providers.Database
       ' Unlike Save and Copy, the user id comes from the caller, not from DatabaseProvider.UserId.
       Command.Parameters.Add("@UserId", SqlDbType.Int).Value = userId
       Command.CommandType = CommandType.StoredProcedure
-      Connection.Open()
-      Command.ExecuteNonQuery()
-      Connection.Close()
+      Try
+        Connection.Open()
+        Command.ExecuteNonQuery()
+      Finally
+        Connection.Close()
+      End Try
     End Sub
 
     ''' <summary>
@@ -600,7 +618,7 @@ Namespace Model.Providers.Database
       ' CommandBehavior.CloseConnection hands the connection to the returned reader. The
       ' connection opened above stays open until the caller closes the reader. Every public loader
       ' does this in its Finally block through the wrapper's Close.
-      Return Command.ExecuteReader(CommandBehavior.CloseConnection)
+      Return ExecuteReaderOwningConnection(Command)
     End Function
 
     ''' <summary>
@@ -613,7 +631,7 @@ Namespace Model.Providers.Database
       Command.Parameters.Add("@TableId", SqlDbType.Int).Value = tableId
       Command.CommandType = CommandType.StoredProcedure
       Connection.Open()
-      Return Command.ExecuteReader(CommandBehavior.CloseConnection)
+      Return ExecuteReaderOwningConnection(Command)
     End Function
 
     ''' <summary>
@@ -625,7 +643,7 @@ Namespace Model.Providers.Database
       Command.Parameters.Add("@LoadExtendedData", SqlDbType.Bit).Value = loadExtendedData
       Command.CommandType = CommandType.StoredProcedure
       Connection.Open()
-      Return Command.ExecuteReader(CommandBehavior.CloseConnection)
+      Return ExecuteReaderOwningConnection(Command)
     End Function
 
     ''' <summary>
@@ -638,7 +656,7 @@ Namespace Model.Providers.Database
       Command.Parameters.Add("@LoadExtendedData", SqlDbType.Bit).Value = loadExtendedData
       Command.CommandType = CommandType.StoredProcedure
       Connection.Open()
-      Return Command.ExecuteReader(CommandBehavior.CloseConnection)
+      Return ExecuteReaderOwningConnection(Command)
     End Function
 
     ''' <summary>
@@ -651,7 +669,7 @@ Namespace Model.Providers.Database
       Command.Parameters.Add("@LoadExtendedData", SqlDbType.Bit).Value = loadExtendedData
       Command.CommandType = CommandType.StoredProcedure
       Connection.Open()
-      Return Command.ExecuteReader(CommandBehavior.CloseConnection)
+      Return ExecuteReaderOwningConnection(Command)
     End Function
 
     ''' <summary>
@@ -667,7 +685,7 @@ Namespace Model.Providers.Database
       Command.Parameters.Add("@userId", SqlDbType.Int).Value = DatabaseProvider.UserId
       Command.CommandType = CommandType.StoredProcedure
       Connection.Open()
-      Return Command.ExecuteReader(CommandBehavior.CloseConnection)
+      Return ExecuteReaderOwningConnection(Command)
     End Function
 
     ''' <summary>
@@ -688,7 +706,7 @@ Namespace Model.Providers.Database
       Command.Parameters.Add("@UserId", SqlDbType.Int).Value = If(ignorePermissions, 0, DatabaseProvider.UserId)
       Command.CommandType = CommandType.StoredProcedure
       Connection.Open()
-      Return Command.ExecuteReader(CommandBehavior.CloseConnection)
+      Return ExecuteReaderOwningConnection(Command)
     End Function
 
     ''' <summary>
@@ -700,7 +718,7 @@ Namespace Model.Providers.Database
       Command.Parameters.Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.UserId
       Command.CommandType = CommandType.StoredProcedure
       Connection.Open()
-      Return Command.ExecuteReader(CommandBehavior.CloseConnection)
+      Return ExecuteReaderOwningConnection(Command)
     End Function
 
     ''' <summary>
@@ -717,8 +735,21 @@ Namespace Model.Providers.Database
       Command.Parameters.Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.UserId
       Command.CommandType = CommandType.StoredProcedure
       Connection.Open()
-      Return Command.ExecuteReader(CommandBehavior.CloseConnection)
+      Return ExecuteReaderOwningConnection(Command)
 
+    End Function
+
+    ''' <summary>
+    ''' Runs the reader with CloseConnection; if it cannot be created, the open connection is
+    ''' released before the error is passed on.
+    ''' </summary>
+    Private Shared Function ExecuteReaderOwningConnection(ByVal command As SqlCommand) As SqlDataReader
+      Try
+        Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        command.Connection.Dispose()
+        Throw
+      End Try
     End Function
 
     ''' <summary>
