@@ -149,14 +149,16 @@ Public Class WorkflowAccess
     End Property
 
     Protected Overrides Sub DeleteInternal(workflowAccessId As Integer)
-        Dim connection As New SqlConnection(DatabaseProvider.ConnectionString)
-        Dim command As New SqlCommand("WorkflowAccess_Delete", connection)
-        command.Parameters.Add("@Id", SqlDbType.Int).Value = workflowAccessId
+        Using connection As New SqlConnection(DatabaseProvider.ConnectionString)
+            Using command As New SqlCommand("WorkflowAccess_Delete", connection)
+                command.Parameters.Add("@Id", SqlDbType.Int).Value = workflowAccessId
 
-        command.CommandType = CommandType.StoredProcedure
-        connection.Open()
-        command.ExecuteNonQuery()
-        connection.Close()
+                command.CommandType = CommandType.StoredProcedure
+                connection.Open()
+                command.ExecuteNonQuery()
+                connection.Close()
+            End Using
+        End Using
     End Sub
 
     Public Overrides Function LoadById(workflowAccessId As Integer) As GartaNia.Fundamentals.Model.Workflow.WorkflowAccess
@@ -204,27 +206,29 @@ Public Class WorkflowAccess
     End Function
 
     Protected Overrides Function SaveInternal(workflowAccess As GartaNia.Fundamentals.Model.Workflow.WorkflowAccess) As Integer
-        Dim connection As New SqlConnection(DatabaseProvider.ConnectionString)
-        Dim command As New SqlCommand("WorkflowAccess_Save", connection)
+        Using connection As New SqlConnection(DatabaseProvider.ConnectionString)
+            Using command As New SqlCommand("WorkflowAccess_Save", connection)
 
-        With command.Parameters
-            .Add("@WorkflowAccessId", SqlDbType.Int).Value = workflowAccess.WorkflowAccessId
-            .Add("@Ticket", SqlDbType.NVarChar, 50).Value = workflowAccess.Ticket
-            .Add("@StartTime", SqlDbType.DateTime).Value = workflowAccess.StartTime
-            .Add("@EndTime", SqlDbType.DateTime).Value = workflowAccess.EndTime
+                With command.Parameters
+                    .Add("@WorkflowAccessId", SqlDbType.Int).Value = workflowAccess.WorkflowAccessId
+                    .Add("@Ticket", SqlDbType.NVarChar, 50).Value = workflowAccess.Ticket
+                    .Add("@StartTime", SqlDbType.DateTime).Value = workflowAccess.StartTime
+                    .Add("@EndTime", SqlDbType.DateTime).Value = workflowAccess.EndTime
 
-            ' The stored procedure's return value carries the id of the saved row.
-            .Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
-        End With
+                    ' The stored procedure's return value carries the id of the saved row.
+                    .Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
+                End With
 
-        command.CommandType = CommandType.StoredProcedure
+                command.CommandType = CommandType.StoredProcedure
 
-        connection.Open()
-        command.ExecuteNonQuery()
-        connection.Close()
-        ' The return value can only be read after the command has executed.
-        workflowAccess.WorkflowAccessId = CInt(command.Parameters("@ReturnId").Value)
-        connection.Dispose()
+                connection.Open()
+                command.ExecuteNonQuery()
+                connection.Close()
+                ' The return value can only be read after the command has executed.
+                workflowAccess.WorkflowAccessId = CInt(command.Parameters("@ReturnId").Value)
+                connection.Dispose()
+            End Using
+        End Using
         Return workflowAccess.WorkflowAccessId
     End Function
 
@@ -361,7 +365,12 @@ Public Class WorkflowAccess
         connection.Open()
         ' The connection stays open until the returned reader is closed, so the caller must close
         ' it.
-        Return command.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            connection.Dispose()
+            Throw
+        End Try
     End Function
 
     Private Function WorkflowAccessLoadActive_DR() As SqlDataReader
@@ -372,7 +381,12 @@ Public Class WorkflowAccess
         connection.Open()
         ' The connection stays open until the returned reader is closed, so the caller must close
         ' it.
-        Return command.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return command.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            connection.Dispose()
+            Throw
+        End Try
     End Function
 
 #End Region
