@@ -45,8 +45,11 @@ Namespace Model.Providers.Database
       com.Parameters.Add("@Id", SqlDbType.Int).Value = id
       com.CommandType = CommandType.StoredProcedure
       con.Open()
-      com.ExecuteNonQuery()
-      con.Close()
+      Try
+        com.ExecuteNonQuery()
+      Finally
+        con.Close()
+      End Try
     End Sub
 
     Public Overrides Function Save(workflowActivityLogEntry As Model.Workflow.WorkflowActivityLogEntry) As Integer
@@ -74,8 +77,11 @@ Namespace Model.Providers.Database
       End With
       com.CommandType = CommandType.StoredProcedure
       con.Open()
-      com.ExecuteNonQuery()
-      con.Close()
+      Try
+        com.ExecuteNonQuery()
+      Finally
+        con.Close()
+      End Try
       ' The return value is only filled in once ExecuteNonQuery has completed, so this read must
       ' stay after it. The id is also written back onto the passed entry, so the caller's object
       ' carries the stored id as well as receiving it.
@@ -266,8 +272,11 @@ Namespace Model.Providers.Database
       End With
       com.CommandType = CommandType.StoredProcedure
       con.Open()
-      com.ExecuteNonQuery()
-      con.Close()
+      Try
+        com.ExecuteNonQuery()
+      Finally
+        con.Close()
+      End Try
 
       Dim ExistsReturn As Boolean
       ExistsReturn = CType(com.Parameters("@ReturnResult").Value, Boolean)
