@@ -33,9 +33,12 @@ Namespace Model.Providers.Database
       Command.Parameters.Add("@Id", SqlDbType.Int).Value = workflowExternalSiteRelationId
       Command.CommandType = CommandType.StoredProcedure
 
-      Connection.Open()
-      Command.ExecuteNonQuery()
-      Connection.Close()
+      Try
+        Connection.Open()
+        Command.ExecuteNonQuery()
+      Finally
+        Connection.Close()
+      End Try
     End Sub
 
     ''' <summary>
@@ -53,9 +56,12 @@ Namespace Model.Providers.Database
       Command.Parameters.Add("@Type", SqlDbType.Int).Value = workflowExternalSiteRelationType
       Command.CommandType = CommandType.StoredProcedure
 
-      Connection.Open()
-      Command.ExecuteNonQuery()
-      Connection.Close()
+      Try
+        Connection.Open()
+        Command.ExecuteNonQuery()
+      Finally
+        Connection.Close()
+      End Try
     End Sub
 
     ''' <summary>
@@ -125,9 +131,12 @@ Namespace Model.Providers.Database
       End With
       Command.CommandType = CommandType.StoredProcedure
 
-      Connection.Open()
-      Command.ExecuteNonQuery()
-      Connection.Close()
+      Try
+        Connection.Open()
+        Command.ExecuteNonQuery()
+      Finally
+        Connection.Close()
+      End Try
 
       ' This must come after ExecuteNonQuery, because the return value is only filled once the
       ' command has run. It overwrites the id on the passed object, so the caller's instance holds
