@@ -96,7 +96,13 @@ Namespace Model.Providers.Database
 			conn.Open()
 			' With CloseConnection, the connection stays open until the reader is closed. The
 			' caller's Finally block, which closes the wrapper, is what releases it.
-			Dim dr As SqlDataReader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Dim dr As SqlDataReader
+			Try
+				dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				conn.Dispose()
+				Throw
+			End Try
 
 			Return dr
 		End Function
@@ -308,7 +314,13 @@ Namespace Model.Providers.Database
 			cmd.CommandType = CommandType.StoredProcedure
 
 			conn.Open()
-			Dim dr As SqlDataReader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Dim dr As SqlDataReader
+			Try
+				dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				conn.Dispose()
+				Throw
+			End Try
 
 			Return dr
 		End Function
@@ -516,7 +528,13 @@ Namespace Model.Providers.Database
 			cmd.CommandType = CommandType.StoredProcedure
 
 			conn.Open()
-			Dim dr As SqlDataReader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Dim dr As SqlDataReader
+			Try
+				dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				conn.Dispose()
+				Throw
+			End Try
 
 			Return dr
 		End Function
@@ -728,7 +746,13 @@ Namespace Model.Providers.Database
 			cmd.CommandType = CommandType.StoredProcedure
 
 			conn.Open()
-			Dim dr As SqlDataReader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Dim dr As SqlDataReader
+			Try
+				dr = cmd.ExecuteReader(CommandBehavior.CloseConnection)
+			Catch
+				conn.Dispose()
+				Throw
+			End Try
 
 			Return dr
 		End Function
@@ -902,10 +926,13 @@ Namespace Model.Providers.Database
 			cmd.CommandType = CommandType.StoredProcedure
 
 			conn.Open()
-			cmd.ExecuteNonQuery()
-			' Output and return parameter values stay on the command after the connection closes,
-			' so reading them below is still valid.
-			conn.Close()
+			Try
+				cmd.ExecuteNonQuery()
+			Finally
+				' Output and return parameter values stay on the command after the connection closes,
+				' so reading them below is still valid.
+				conn.Close()
+			End Try
 			' The procedure's RETURN value replaces the id on the passed object, so after Save the
 			' object carries the id the database reports. Callers should use the returned value
 			' rather than the id they passed in.
@@ -941,8 +968,11 @@ Namespace Model.Providers.Database
 			cmd.CommandType = CommandType.StoredProcedure
 
 			conn.Open()
-			cmd.ExecuteNonQuery()
-			conn.Close()
+			Try
+				cmd.ExecuteNonQuery()
+			Finally
+				conn.Close()
+			End Try
 			' Started comes from the procedure's output parameter, so the stored start time is set
 			' by the database, not the client clock. The procedure must put a date in
 			' @ReturnStartedDate for this assignment to succeed.
@@ -977,8 +1007,11 @@ Namespace Model.Providers.Database
 			cmd.CommandType = CommandType.StoredProcedure
 
 			conn.Open()
-			cmd.ExecuteNonQuery()
-			conn.Close()
+			Try
+				cmd.ExecuteNonQuery()
+			Finally
+				conn.Close()
+			End Try
 			' As with Started, the completion time is whatever the procedure writes to
 			' @ReturnCompletedDate. The caller's object is updated in place and the same value is
 			' returned.
