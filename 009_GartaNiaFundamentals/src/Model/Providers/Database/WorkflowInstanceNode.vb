@@ -29,8 +29,10 @@ Public Class WorkflowInstanceNode
     Public Overrides Function LoadAll(filter As WorkflowInstanceFilter2_8) As GartaNiaObjectList(Of Fundamentals.Model.Workflow.WorkflowInstanceNode)
         Dim dataStore As New GartaNiaObjectList(Of Fundamentals.Model.Workflow.WorkflowInstanceNode)
         Dim dr As WorkflowInstanceNodeLoadAll
+        Dim reader As SqlClient.SqlDataReader = Nothing
         Try
-            dr = New WorkflowInstanceNodeLoadAll(WorkflowInstanceNodeLoadAll_DR(filter))
+            reader = WorkflowInstanceNodeLoadAll_DR(filter)
+            dr = New WorkflowInstanceNodeLoadAll(reader)
             Do While dr.Read()
                 Dim objectData As Fundamentals.Model.Workflow.WorkflowInstanceNode = Fundamentals.Model.Workflow.WorkflowInstanceNode.Create(Me.DatabaseProvider)
                 FillProperties(objectData, dr)
@@ -42,6 +44,8 @@ Public Class WorkflowInstanceNode
             ' closes its connection, because the reader was opened with CloseConnection.
             If dr IsNot Nothing Then
                 dr.Close()
+            ElseIf reader IsNot Nothing Then
+                reader.Close()
             End If
         End Try
         Return dataStore
@@ -95,14 +99,15 @@ Public Class WorkflowInstanceNode
         Dim startedFrom As DateTime = filter.StartedCustomTimePeriod.DateFrom
         ' The client's offset is in whole hours. Subtracting it turns a client-local time into
         ' UTC. For example, an offset of 2 moves 10:00 to 08:00.
-        startedFrom = CheckAndConvertToUtc(startedFrom, filter.CompletedCustomTimePeriod.ClientUtcOffset)
+        startedFrom = CheckAndConvertToUtc(startedFrom, filter.StartedCustomTimePeriod.ClientUtcOffset)
         cmd.Parameters.Add("@startedFrom", SqlDbType.DateTime).Value = startedFrom
 
         Dim startedTo As DateTime = filter.StartedCustomTimePeriod.DateTo
         ' Extends the upper bound to the last millisecond of the day, so rows started during
         ' DateTo are included. DateTo at 00:00 becomes 23:59:59.999 of the same day.
+        startedTo = startedTo.Date
         startedTo = startedTo.AddDays(1).AddMilliseconds(-1)
-        startedTo = CheckAndConvertToUtc(startedTo, filter.CompletedCustomTimePeriod.ClientUtcOffset)
+        startedTo = CheckAndConvertToUtc(startedTo, filter.StartedCustomTimePeriod.ClientUtcOffset)
         cmd.Parameters.Add("@startedTo", SqlDbType.DateTime).Value = startedTo
 
         Dim completedFrom As DateTime = filter.CompletedCustomTimePeriod.DateFrom
@@ -121,7 +126,12 @@ Public Class WorkflowInstanceNode
         cmd.CommandType = CommandType.StoredProcedure
         Connection.Open()
         ' CommandBehavior.CloseConnection ties the connection's lifetime to the reader.
-        Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+        Try
+            Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
+        Catch
+            Connection.Close()
+            Throw
+        End Try
     End Function
 
     'Convert passed date to Sql date. If the date is less or larger than Sql min or max dates, if so, set min
