@@ -47,8 +47,11 @@ Public Class WorkflowSendEvent
         End With
         cmd.CommandType = CommandType.StoredProcedure
         Connection.Open()
-        cmd.ExecuteNonQuery()
-        Connection.Close()
+        Try
+            cmd.ExecuteNonQuery()
+        Finally
+            Connection.Close()
+        End Try
         'check if we got some value back from the RecordId
         Dim returnValue As Integer = CType(cmd.Parameters("@ReturnId").Value, Integer)
         Connection.Dispose()
@@ -70,9 +73,12 @@ Public Class WorkflowSendEvent
         End With
         cmd.CommandType = CommandType.StoredProcedure
         Connection.Open()
-        cmd.ExecuteNonQuery()
-        Connection.Close()
-        Connection.Dispose()
+        Try
+            cmd.ExecuteNonQuery()
+        Finally
+            Connection.Close()
+            Connection.Dispose()
+        End Try
     End Sub
 
     ''' <summary>
@@ -334,8 +340,11 @@ Public Class WorkflowSendEvent
         cmd.Parameters.Add("@WorkflowSendEventId", SqlDbType.Int).Value = workflowSendEventId
         cmd.CommandType = CommandType.StoredProcedure
         Connection.Open()
-        cmd.ExecuteNonQuery()
-        Connection.Close()
+        Try
+            cmd.ExecuteNonQuery()
+        Finally
+            Connection.Close()
+        End Try
     End Sub
 
     ''' <summary>
@@ -346,8 +355,11 @@ Public Class WorkflowSendEvent
         Dim cmd As SqlClient.SqlCommand = New SqlClient.SqlCommand("WorkflowSendEvent_DeleteAll", Connection)
         cmd.CommandType = CommandType.StoredProcedure
         Connection.Open()
-        cmd.ExecuteNonQuery()
-        Connection.Close()
+        Try
+            cmd.ExecuteNonQuery()
+        Finally
+            Connection.Close()
+        End Try
     End Sub
 
 #End Region
