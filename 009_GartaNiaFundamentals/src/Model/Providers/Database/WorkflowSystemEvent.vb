@@ -44,9 +44,12 @@ Namespace Model.Providers.Database
       command.CommandType = CommandType.StoredProcedure
 
       connection.Open()
-      command.ExecuteNonQuery()
-      connection.Close()
-      connection.Dispose()
+      Try
+        command.ExecuteNonQuery()
+      Finally
+        connection.Close()
+        connection.Dispose()
+      End Try
     End Sub
 
     ''' <summary>
@@ -63,8 +66,11 @@ Namespace Model.Providers.Database
       End With
 
       connection.Open()
-      command.ExecuteNonQuery()
-      connection.Close()
+      Try
+        command.ExecuteNonQuery()
+      Finally
+        connection.Close()
+      End Try
     End Sub
 #End Region
 
@@ -231,7 +237,12 @@ Namespace Model.Providers.Database
       command.CommandType = CommandType.StoredProcedure
 
       connection.Open()
-      Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        connection.Close()
+        Throw
+      End Try
     End Function
 #End Region
 
@@ -247,7 +258,12 @@ Namespace Model.Providers.Database
       command.CommandType = CommandType.StoredProcedure
 
       connection.Open()
-      Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        connection.Close()
+        Throw
+      End Try
     End Function
 
 #End Region
@@ -266,7 +282,12 @@ Namespace Model.Providers.Database
       command.CommandType = CommandType.StoredProcedure
 
       connection.Open()
-      Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        connection.Close()
+        Throw
+      End Try
 
     End Function
 #End Region
@@ -283,7 +304,12 @@ Namespace Model.Providers.Database
       command.CommandType = CommandType.StoredProcedure
 
       connection.Open()
-      Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Try
+        Return command.ExecuteReader(CommandBehavior.CloseConnection)
+      Catch
+        connection.Close()
+        Throw
+      End Try
 
     End Function
 #End Region
