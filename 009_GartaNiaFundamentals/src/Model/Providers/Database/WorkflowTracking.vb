@@ -52,9 +52,10 @@ Namespace Model.Providers.Database
         command.ExecuteNonQuery()
         transaction.Commit()
       Catch ex As Exception
-        ' The exception is not rethrown after the rollback, so the caller gets no signal that the
-        ' delete failed.
+        ' The exception is rethrown after the rollback, so the caller learns that the delete
+        ' failed.
         transaction.Rollback()
+        Throw
       Finally
         connection.Close()
       End Try
@@ -87,8 +88,11 @@ Namespace Model.Providers.Database
       command.CommandType = CommandType.StoredProcedure
 
       connection.Open()
-      command.ExecuteNonQuery()
-      connection.Close()
+      Try
+        command.ExecuteNonQuery()
+      Finally
+        connection.Close()
+      End Try
 
       ' Return values are filled in once ExecuteNonQuery completes, so reading the value after
       ' Close still works.
@@ -114,8 +118,11 @@ Namespace Model.Providers.Database
       command.CommandType = CommandType.StoredProcedure
 
       connection.Open()
-      command.ExecuteNonQuery()
-      connection.Close()
+      Try
+        command.ExecuteNonQuery()
+      Finally
+        connection.Close()
+      End Try
 
       Dim returnValue As Integer = CInt(command.Parameters("@ReturnId").Value)
       connection.Dispose()
