@@ -160,10 +160,12 @@ Namespace Model.Providers.Database
 
             objectConnection.Open()
 
-            ' Runs the delete only after the connection has been opened above.
-            objectCommand.ExecuteNonQuery()
-
-            objectConnection.Close()
+            Try
+                ' Runs the delete only after the connection has been opened above.
+                objectCommand.ExecuteNonQuery()
+            Finally
+                objectConnection.Close()
+            End Try
 
         End Sub
 
@@ -242,8 +244,11 @@ Namespace Model.Providers.Database
             ' the return value is read. ReturnValue parameters stay readable after the connection
             ' closes.
             objectConnection.Open()
-            objectCommand.ExecuteNonQuery()
-            objectConnection.Close()
+            Try
+                objectCommand.ExecuteNonQuery()
+            Finally
+                objectConnection.Close()
+            End Try
 
             ' The stored procedure's RETURN value becomes the version id. It is written back onto
             ' the object passed in and also returned. It can only be read once ExecuteNonQuery has
@@ -459,7 +464,7 @@ Namespace Model.Providers.Database
             Dim objectConnection As New SqlConnection(DatabaseProvider.ConnectionString)
             Dim objectCommand As New SqlCommand("WorkflowVersion_LoadByPublishedFileName", objectConnection)
 
-            objectCommand.Parameters.Add("@publishedFileName", SqlDbType.NVarChar, 80).Value = publishedFileName
+            objectCommand.Parameters.Add("@publishedFileName", SqlDbType.NVarChar, 500).Value = publishedFileName
 
             objectCommand.CommandType = CommandType.StoredProcedure
             objectConnection.Open()
