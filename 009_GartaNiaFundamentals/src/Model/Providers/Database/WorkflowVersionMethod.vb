@@ -42,9 +42,12 @@ Namespace Model.Providers.Database
             Dim cm As New SqlClient.SqlCommand("WorkflowVersionMethod_Delete", cn)
             cm.Parameters.Add("@WorkflowVersionMethodId", SqlDbType.Int).Value = workflowVersionMethodId
             cm.CommandType = CommandType.StoredProcedure
-            cn.Open()
-            cm.ExecuteNonQuery()
-            cn.Close()
+            Try
+                cn.Open()
+                cm.ExecuteNonQuery()
+            Finally
+                cn.Close()
+            End Try
         End Sub
 
         ''' <summary>
@@ -99,13 +102,16 @@ Namespace Model.Providers.Database
                 .Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
             End With
             cm.CommandType = CommandType.StoredProcedure
-            cn.Open()
-            cm.ExecuteNonQuery()
-            cn.Close()
-            ' The parameter keeps its value after the connection closes, so reading it here is
-            ' valid.
-            workflowVersionMethod.WorkflowVersionMethodId = CInt(cm.Parameters("@ReturnId").Value)
-            cn.Dispose()
+            Try
+                cn.Open()
+                cm.ExecuteNonQuery()
+                cn.Close()
+                ' The parameter keeps its value after the connection closes, so reading it here is
+                ' valid.
+                workflowVersionMethod.WorkflowVersionMethodId = CInt(cm.Parameters("@ReturnId").Value)
+            Finally
+                cn.Dispose()
+            End Try
 
             Return workflowVersionMethod.WorkflowVersionMethodId
         End Function
@@ -138,7 +144,12 @@ Namespace Model.Providers.Database
             cm.Parameters.Add("@WorkflowVersionId", SqlDbType.Int).Value = workflowVersionId
             cm.CommandType = CommandType.StoredProcedure
             cn.Open()
-            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Close()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
