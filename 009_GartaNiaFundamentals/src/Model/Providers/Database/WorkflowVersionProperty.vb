@@ -34,13 +34,14 @@ Namespace Model.Providers.Database
 #Region "Methods"
 
         Public Overrides Sub Delete(ByVal workflowVersionPropertyId As Integer)
-            Dim cn As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
-            Dim cm As New SqlClient.SqlCommand("WorkflowVersionProperty_Delete", cn)
-            cm.Parameters.Add("@WorkflowVersionPropertyId", SqlDbType.Int).Value = workflowVersionPropertyId
-            cm.CommandType = CommandType.StoredProcedure
-            cn.Open()
-            cm.ExecuteNonQuery()
-            cn.Close()
+            Using cn As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
+                Dim cm As New SqlClient.SqlCommand("WorkflowVersionProperty_Delete", cn)
+                cm.Parameters.Add("@WorkflowVersionPropertyId", SqlDbType.Int).Value = workflowVersionPropertyId
+                cm.CommandType = CommandType.StoredProcedure
+                cn.Open()
+                cm.ExecuteNonQuery()
+                cn.Close()
+            End Using
         End Sub
 
         ''' <summary>
@@ -76,26 +77,27 @@ Namespace Model.Providers.Database
         ''' object and also returned.
         ''' </summary>
         Public Overrides Function Save(ByVal workflowVersionProperty As Fundamentals.Model.Workflow.WorkflowVersionProperty) As Integer
-            Dim cn As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
-            Dim cm As New SqlClient.SqlCommand("WorkflowVersionProperty_Save", cn)
-            With cm.Parameters
-                .Add("@WorkflowVersionPropertyId", SqlDbType.Int).Value = workflowVersionProperty.WorkflowVersionPropertyId
-                .Add("@WorkflowVersionId", SqlDbType.Int).Value = workflowVersionProperty.WorkflowVersionId
-                ' A Name longer than 200 characters is cut to 200 when sent.
-                .Add("@Name", SqlDbType.NVarChar, 200).Value = workflowVersionProperty.Name
-                ' The enum's numeric value is what gets stored. Renumbering members of
-                ' WorkflowPropertyDataTypes changes the meaning of rows already saved.
-                .Add("@DataType", SqlDbType.Int).Value = CInt(workflowVersionProperty.DataType)
-                ' A procedure that ends without RETURN yields 0, which would become the object's
-                ' id.
-                .Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
-            End With
-            cm.CommandType = CommandType.StoredProcedure
-            cn.Open()
-            cm.ExecuteNonQuery()
-            cn.Close()
-            workflowVersionProperty.WorkflowVersionPropertyId = CInt(cm.Parameters("@ReturnId").Value)
-            cn.Dispose()
+            Using cn As New SqlClient.SqlConnection(DatabaseProvider.ConnectionString)
+                Dim cm As New SqlClient.SqlCommand("WorkflowVersionProperty_Save", cn)
+                With cm.Parameters
+                    .Add("@WorkflowVersionPropertyId", SqlDbType.Int).Value = workflowVersionProperty.WorkflowVersionPropertyId
+                    .Add("@WorkflowVersionId", SqlDbType.Int).Value = workflowVersionProperty.WorkflowVersionId
+                    ' A Name longer than 200 characters is cut to 200 when sent.
+                    .Add("@Name", SqlDbType.NVarChar, 200).Value = workflowVersionProperty.Name
+                    ' The enum's numeric value is what gets stored. Renumbering members of
+                    ' WorkflowPropertyDataTypes changes the meaning of rows already saved.
+                    .Add("@DataType", SqlDbType.Int).Value = CInt(workflowVersionProperty.DataType)
+                    ' A procedure that ends without RETURN yields 0, which would become the object's
+                    ' id.
+                    .Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
+                End With
+                cm.CommandType = CommandType.StoredProcedure
+                cn.Open()
+                cm.ExecuteNonQuery()
+                cn.Close()
+                workflowVersionProperty.WorkflowVersionPropertyId = CInt(cm.Parameters("@ReturnId").Value)
+                cn.Dispose()
+            End Using
 
             Return workflowVersionProperty.WorkflowVersionPropertyId
         End Function
@@ -130,7 +132,12 @@ Namespace Model.Providers.Database
             cm.Parameters.Add("@WorkflowVersionId", SqlDbType.Int).Value = workflowVersionId
             cm.CommandType = CommandType.StoredProcedure
             cn.Open()
-            Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Try
+                Return cm.ExecuteReader(CommandBehavior.CloseConnection)
+            Catch
+                cn.Dispose()
+                Throw
+            End Try
         End Function
 
         ''' <summary>
