@@ -141,9 +141,13 @@ Namespace Model.Providers.Database
 		cm.Parameters.Add("@Country", SqlDbType.NVarChar, 50).Value = country
 		cm.Parameters.Add("@ReturnId", SqlDbType.Int).Direction = ParameterDirection.ReturnValue
 		cm.CommandType = CommandType.StoredProcedure
-		cn.Open()
-		cm.ExecuteNonQuery()
-		cn.Close()
+		Try
+			cn.Open()
+			cm.ExecuteNonQuery()
+		Finally
+			cn.Close()
+			cn.Dispose()
+		End Try
 		' The return value stays on the parameter after the connection is closed. Any non-zero
 		' result reads as True.
 		Dim returnValue As Boolean = CBool(cm.Parameters("@ReturnId").Value)
