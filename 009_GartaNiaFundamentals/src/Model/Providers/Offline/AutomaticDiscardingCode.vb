@@ -65,9 +65,10 @@ Namespace Model.Providers.Offline
         ''' </summary>
         Public Overrides Function Delete(ByVal automaticDiscardingCodeId As Integer) As Integer
             If SharedOnlineProvider IsNot Nothing Then
-                SharedOnlineProvider.AutomaticDiscardingCode.Delete(automaticDiscardingCodeId)
+                Dim _Result As Integer = SharedOnlineProvider.AutomaticDiscardingCode.Delete(automaticDiscardingCodeId)
 
                 ClearCashe()
+                Return _Result
             Else
                 Throw New NotImplementedException("Offline provider shouldn't call Delete method for this object type")
             End If
