@@ -145,7 +145,7 @@ Namespace Model.Providers.Offline
         Public Overrides Function RestoreDocument(ByVal documentId As Integer, Optional parentId As Integer = 0, Optional parentType As NodeType = Nothing) As Boolean
 
             If SharedOnlineProvider IsNot Nothing Then
-                Return SharedOnlineProvider.Document.RestoreDocument(documentId, parentId)
+                Return SharedOnlineProvider.Document.RestoreDocument(documentId, parentId, parentType)
             Else
                 Throw New NotImplementedException("Offline provider shouldn't call RestoreDocument method for this object type")
             End If
@@ -284,7 +284,7 @@ Namespace Model.Providers.Offline
         ''' </summary>
         Public Overrides Function LoadById(ByVal documentId As Integer, ByVal isLoadParts As Boolean, Optional ByVal logViewProperties As Boolean = False, Optional ByVal logViewContent As Boolean = False, Optional ByVal loadAllProperties As Boolean = False, Optional ByVal loadMailList As Boolean = False, Optional loadKeyWords As Boolean = False, Optional loadConversations As Boolean = False) As Fundamentals.Model.Document
             If SharedOnlineProvider IsNot Nothing Then
-                Return SharedOnlineProvider.Document.LoadById(documentId, isLoadParts, logViewProperties, logViewContent, loadAllProperties, loadMailList, loadKeyWords)
+                Return SharedOnlineProvider.Document.LoadById(documentId, isLoadParts, logViewProperties, logViewContent, loadAllProperties, loadMailList, loadKeyWords, loadConversations)
             Else
                 Return KeptDocument(documentId)
             End If
@@ -403,7 +403,7 @@ Namespace Model.Providers.Offline
 
             If SharedOnlineProvider IsNot Nothing Then
                 Return SharedOnlineProvider.Document.CheckIn(documentVersion, documentId, comment, actionType, keepDocumentCheckedOut, cultureName, logActionId, docsOpen, userId, logActionType, setlastEditedDate, pathToThumbnail, setCurrentPublished, lastEditedDate, publishedDate, skipChangingLastEditedPublished,
-                                                             newStatusId, homeDirectoryPath, feedBackMessages, contentPath, False)
+                                                             newStatusId, homeDirectoryPath, feedBackMessages, contentPath, isSilentCheckin, prev_pathToThumbnail)
             Else
                 Throw New NotImplementedException("Offline provider shouldn't call CheckIn method for this object type")
             End If
@@ -514,7 +514,7 @@ Namespace Model.Providers.Offline
 
         Public Overrides Function ShowSpecificVersion(ByVal documentId As Integer, ByVal versionId As Integer, Optional ByVal logAction As Boolean = False, Optional ignoreNamingTags As Boolean = False) As Fundamentals.Model.Document
             If SharedOnlineProvider IsNot Nothing Then
-                Return SharedOnlineProvider.Document.ShowSpecificVersion(documentId, versionId, logAction, False)
+                Return SharedOnlineProvider.Document.ShowSpecificVersion(documentId, versionId, logAction, ignoreNamingTags)
             Else
                 Throw New NotImplementedException("Offline provider shouldn't call ShowSpecificVersion method for this object type")
             End If
@@ -545,7 +545,7 @@ Namespace Model.Providers.Offline
                                                                           ByVal cultureName As String, ByVal starttWF As Boolean, ByVal resizeImage As Boolean,
                                                                           ByVal copyPartsToParentFile As GartaNia.Fundamentals.Model.Part.Part.CopyPartsFromDocumentToParentFile) As Fundamentals.Model.Document
             If SharedOnlineProvider IsNot Nothing Then
-                Return SharedOnlineProvider.Document.CreateDocumentFromUploadedInOutlookFile(document, uploadFileName, key, cultureName, starttWF, False, copyPartsToParentFile)
+                Return SharedOnlineProvider.Document.CreateDocumentFromUploadedInOutlookFile(document, uploadFileName, key, cultureName, starttWF, resizeImage, copyPartsToParentFile)
             Else
                 Throw New NotImplementedException("Offline provider should not call CreateDocumentFromUploadedInOutlookFile")
             End If
@@ -1065,7 +1065,7 @@ Namespace Model.Providers.Offline
 
         Public Overrides Function SaveStatus(ByVal documentId As Integer, ByVal newStatus As Integer, ByVal changedOnDocumentFlow As Boolean, Optional callerSource As CallerSource = CallerSource.General) As Boolean
             If SharedOnlineProvider IsNot Nothing Then
-                Return SharedOnlineProvider.Document.SaveStatus(documentId, newStatus, changedOnDocumentFlow)
+                Return SharedOnlineProvider.Document.SaveStatus(documentId, newStatus, changedOnDocumentFlow, callerSource)
             Else
                 Throw New NotImplementedException("Offline provider shouldn't call SaveStatus method for this object type")
             End If
@@ -1233,7 +1233,7 @@ Namespace Model.Providers.Offline
 
         Public Overrides Function CreateLinkToDNO(ByVal documentId As Integer, ByVal action As TypeDNOShortcutAction, Optional shortcutId As Integer = Nothing) As String
             If SharedOnlineProvider IsNot Nothing Then
-                Return SharedOnlineProvider.Document.CreateLinkToDNO(documentId, action, Nothing)
+                Return SharedOnlineProvider.Document.CreateLinkToDNO(documentId, action, shortcutId)
             Else
                 Throw New NotImplementedException("Offline provider shouldn't call CreateLinkToDNO method for this object type")
             End If
@@ -1755,7 +1755,7 @@ Namespace Model.Providers.Offline
 
         Public Overrides Sub SaveSigningRoleTypeId(documentId As Integer, ByVal newSigningRoleTypeId As Integer, Optional UserId As Integer = Nothing)
             If SharedOnlineProvider IsNot Nothing Then
-                SharedOnlineProvider.Document.SaveSigningRoleTypeId(documentId, newSigningRoleTypeId)
+                SharedOnlineProvider.Document.SaveSigningRoleTypeId(documentId, newSigningRoleTypeId, UserId)
             Else
                 Throw New NotImplementedException("Offline provider shouldn't call SaveSigningRoleTypeId method for this object type")
             End If
