@@ -85,6 +85,7 @@ Public Class DocumentStatus
 					Return GartaNiaObjectList(Of Model.DocumentStatus).FromXmlString(OfflineProvider.DocumentStatus, offlineContent)
 				End If
 			Catch
+				If SharedOnlineProvider Is Nothing Then Throw
 				Return SharedOnlineProvider.DocumentStatus.LoadAll()
 			End Try
 		ElseIf SharedOnlineProvider IsNot Nothing Then
