@@ -14,7 +14,7 @@ Namespace Model.Providers.Offline.Icon
         Private Const ROOT_NODE_NAME As String = "gartaniaIcons"
 
         ''' <summary>
-        ''' Shared across instances. Once set, it is never reloaded from disk through IconList.
+        ''' Shared across instances. Once set, it is not reloaded from disk through IconList until UpdateOffline clears it.
         ''' </summary>
         Private Shared _IconList As GartaNiaObjectList(Of Model.Icon.Icon)
 
@@ -121,6 +121,7 @@ Namespace Model.Providers.Offline.Icon
             Else
                 Me.SaveFile(String.Empty, updateDate)
             End If
+            _IconList = Nothing
         End Sub
 
         Public Overrides Function LoadAll() As GartaNiaObjectList(Of Model.Icon.Icon)
@@ -186,6 +187,7 @@ Namespace Model.Providers.Offline.Icon
             End If
 
             Me.IconList.Add(icon)
+            Return icon.IconId
         End Function
 
         ''' <summary>
