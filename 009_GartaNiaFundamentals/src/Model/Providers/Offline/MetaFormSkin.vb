@@ -45,10 +45,11 @@ Namespace Model.Providers.Offline
 
         Public Overrides Function Delete(metaFormId As Integer) As Integer
             If SharedOnlineProvider IsNot Nothing Then
-                SharedOnlineProvider.MetaForms_Skin.Delete(metaFormId)
+                Dim result As Integer = SharedOnlineProvider.MetaForms_Skin.Delete(metaFormId)
                 ' The cache is cleared only after the online delete returns, so a delete that
                 ' throws leaves the cache as it was.
                 ClearCashe()
+                Return result
             Else
                 Throw New NotImplementedException($"Offline provider shouldn't call Delete method for this object type")
             End If
