@@ -79,9 +79,9 @@ Namespace Model.Providers.Offline
         Private Sub RemoveFromCache(object_ As GartaNiaObject)
             Dim key As String = object_.GetType().Name
             If _ObjectCache.ContainsKey(key) AndAlso _ObjectCache(key).ContainsKey(GetIdValue(object_)) Then
-                ' The stored file is deleted before the entry leaves the cache.
+                ' The stored file, if it has one, is deleted before the entry leaves the cache.
                 Dim fileInfo As OfflineStorage.OfflineFile = _ObjectCache(key)(GetIdValue(object_)).OfflineFile
-                _OfflineStorage.DeleteFile(fileInfo)
+                If fileInfo IsNot Nothing Then _OfflineStorage.DeleteFile(fileInfo)
                 _ObjectCache(key).Remove(GetIdValue(object_))
             End If
         End Sub
@@ -147,11 +147,13 @@ Namespace Model.Providers.Offline
                 Dim keyId As Integer = GetIdValue(object_)
                 If _ObjectCache(key).ContainsKey(keyId) Then
                     Dim cacheObject As CacheObject = _ObjectCache(key)(keyId)
-                    ' The entry takes the new instance, and its file is rewritten from that
-                    ' instance.
+                    ' The entry takes the new instance, and its file, if it has one, is rewritten
+                    ' from that instance.
                     cacheObject.GartaNiaObject = object_
-                    cacheObject.OfflineFile.Content = cacheObject.GartaNiaObject.ToXmlString()
-                    _OfflineStorage.SaveFile(cacheObject.OfflineFile)
+                    If cacheObject.OfflineFile IsNot Nothing Then
+                        cacheObject.OfflineFile.Content = cacheObject.GartaNiaObject.ToXmlString()
+                        _OfflineStorage.SaveFile(cacheObject.OfflineFile)
+                    End If
                 End If
             End If
         End Sub
