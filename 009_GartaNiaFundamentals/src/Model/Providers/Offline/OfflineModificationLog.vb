@@ -52,9 +52,9 @@ Namespace Model.Providers.Offline
             ' CInt(True) is -1 in VB, so Math.Abs writes "1" for true and "0" for false.
             ' XmlConvert.ToBoolean reads both back.
             rootElement.SetAttribute(NameOf(IsOfflineChanged), Math.Abs(CInt(IsOfflineChanged)).ToString())
-            ' The "u" format appends Z without converting the value to UTC.
-            rootElement.SetAttribute(NameOf(LastEditedOnline), LastEditedOnline.ToString("u"))
-            rootElement.SetAttribute(NameOf(LastEditedOffline), LastEditedOffline.ToString("u"))
+            ' The "u" format appends Z without converting the value to UTC, so convert first.
+            rootElement.SetAttribute(NameOf(LastEditedOnline), LastEditedOnline.ToUniversalTime().ToString("u"))
+            rootElement.SetAttribute(NameOf(LastEditedOffline), LastEditedOffline.ToUniversalTime().ToString("u"))
 
             ' With no document element yet, InsertBefore appends, so the declaration comes before
             ' the root added next.
