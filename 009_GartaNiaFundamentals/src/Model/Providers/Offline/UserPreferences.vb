@@ -156,13 +156,12 @@ Public Class UserPreferences : Inherits GartaNia.Fundamentals.Model.Providers.Pr
             Return 0
         Else
 
-            ' Creates an empty file first. If creating it fails, the exception is ignored and the
-            ' existence check below skips the write.
+            ' Creates an empty file first. If creating it fails, the exception is passed on to the
+            ' caller and nothing is written.
             If Not FSF.File.FileExists(filename) Then
                 Dim fileStream As FileStream = Nothing
                 Try
                     fileStream = System.IO.File.Create(filename)
-                Catch ex As Exception
                 Finally
                     If Not fileStream Is Nothing Then
                         fileStream.Close()
