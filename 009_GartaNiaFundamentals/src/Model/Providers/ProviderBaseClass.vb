@@ -428,7 +428,7 @@ Namespace Model.Providers
 
       Protected Sub SetAttribute(currentElement As XmlElement, attributeName As String, attributeValue As Date)
 
-         SetAttribute(currentElement, attributeName, CStr(attributeValue.ToString("u")))
+         SetAttribute(currentElement, attributeName, CStr(attributeValue.ToUniversalTime().ToString("u")))
       End Sub
 
       Protected Sub SetAttribute(currentElement As XmlElement, attributeName As String, attributeValue As Boolean)
