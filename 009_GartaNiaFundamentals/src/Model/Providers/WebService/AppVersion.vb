@@ -180,7 +180,7 @@ Namespace Model.Providers.WebService
         Private Shared ReadOnly Property AppVer1900 As AppVersion
             Get
                 If _AppVer1900 Is Nothing Then
-                    _AppVer1900 = AppVersion.Create("50.50.0.0")
+                    _AppVer1900 = AppVersion.Create("1.9.0.0")
                 End If
                 Return _AppVer1900
             End Get
