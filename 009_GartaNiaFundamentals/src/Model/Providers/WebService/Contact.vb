@@ -542,9 +542,13 @@ Namespace Model.Providers.WebService
             Else
                 Dim contacts As New GartaNiaObjectList(Of Fundamentals.Model.AddressBook.Contact)
                 ' The reply is the contact XML followed by four counts, all separated by '|':
-                ' xml|totalInList|totalInLetter|visibleInList|visibleInLetter. The split is on
-                ' every '|', so the XML part must not contain that character.
+                ' xml|totalInList|totalInLetter|visibleInList|visibleInLetter. The counts are the
+                ' last four fields, so any '|' inside the XML part is joined back into it.
                 Dim returnValues As String() = resp.ToString().Split("|"c)
+                If returnValues.Length > 5 Then
+                    Dim n As Integer = returnValues.Length
+                    returnValues = New String() {String.Join("|", returnValues, 0, n - 4), returnValues(n - 4), returnValues(n - 3), returnValues(n - 2), returnValues(n - 1)}
+                End If
                 Dim contactsString As String = If(returnValues.Length > 0, returnValues(0), "")
                 ' A missing count field falls back to 0. A field that is present but not numeric
                 ' makes CType throw InvalidCastException instead.
@@ -867,6 +871,7 @@ Namespace Model.Providers.WebService
         Public Overrides Function LoadCpr(contactId As Integer, logViewCpr As Boolean) As String
             Dim req As New Provider.Request()
             req.Parameters.Add("contactId", contactId)
+            req.Parameters.Add("logViewCpr", logViewCpr)
             ' There is no ServerReturnedNull check here. The response text is returned as it
             ' stands.
             Return Me.WebServiceProvider.Execute(Job.LoadCpr, req).ToString()
@@ -977,7 +982,12 @@ Namespace Model.Providers.WebService
             req.Parameters.Add("synchronizeSource", synchronizeSource)
             req.Parameters.Add("synchronizeId", synchronizeId)
             req.Parameters.Add("logViewProperties", logViewProperties)
-            Me.WebServiceProvider.Execute(Job.LoadContactBySynchronizeSourceAndId, req)
+            Dim resp As Provider.Response = Me.WebServiceProvider.Execute(Job.LoadContactBySynchronizeSourceAndId, req)
+            If resp.ServerReturnedNull Then
+                Return Nothing
+            Else
+                Return GartaNia.Fundamentals.Model.AddressBook.Contact.FromXml(Me.Provider, resp.ToXmlElement())
+            End If
         End Function
 
         ''' <summary>
