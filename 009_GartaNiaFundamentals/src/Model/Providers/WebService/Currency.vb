@@ -73,7 +73,7 @@ Namespace Model.Providers.Webservice
             End If
 
             ' A match in the full list returns at once, so no request by id is sent.
-            For Each currency In LoadAll()
+            For Each currency In If(LoadAll(), New GartaNiaObjectList(Of Model.Currency.Currency))
                 If currency.CurrencyId = currencyId Then
                     Return currency
                 End If
