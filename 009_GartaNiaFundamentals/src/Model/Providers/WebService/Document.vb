@@ -153,7 +153,7 @@ Namespace Model.Providers.WebService
 
             Dim request As New Provider.Request
             Dim response As Provider.Response = WebServiceProvider.Execute(Job.EmptyTemplateRecycleBinDoc, request)
-            Return False
+            Return CBool(response.ToString)
 
         End Function
 #End Region
@@ -675,6 +675,11 @@ Namespace Model.Providers.WebService
             request.Parameters.Add("implementMSOPproperties", implementMSOPproperties)
 
             Dim response As Provider.Response = WebServiceProvider.Execute(Job.CheckInDocument, request)
+            If response.ServerReturnedNull Then
+                Return Nothing
+            Else
+                Return CInt(response.ToString)
+            End If
 
         End Function
 
@@ -687,6 +692,11 @@ Namespace Model.Providers.WebService
             request.Parameters.Add("logActionId", CInt(logActionId))
 
             Dim response As Provider.Response = WebServiceProvider.Execute(Job.PublishDocumentByUser, request)
+            If response.ServerReturnedNull Then
+                Return Nothing
+            Else
+                Return CInt(response.ToString)
+            End If
 
         End Function
 #End Region
@@ -723,17 +733,20 @@ Namespace Model.Providers.WebService
                 cloneProvider = WebServiceProvider
             End If
 
-            Dim response As Provider.Response = cloneProvider.Execute(Job.ShowActive, request)
+            Try
+                Dim response As Provider.Response = cloneProvider.Execute(Job.ShowActive, request)
 
-            If response.ServerReturnedNull Then
-                Return Nothing
-            Else
+                If response.ServerReturnedNull Then
+                    Return Nothing
+                Else
+                    Return Model.Document.FromXml(Me.Provider, response.ToXmlElement)
+                End If
+            Finally
                 If cloneProvider IsNot Nothing Then
                     cloneProvider.Dispose()
                 End If
                 cloneProvider = Nothing
-                Return Model.Document.FromXml(Me.Provider, response.ToXmlElement)
-            End If
+            End Try
         End Function
 
         Public Overrides Sub CopyActiveVersion(documentId As Integer, destinationPath As String)
