@@ -68,6 +68,7 @@ Namespace Model.Providers.WebService
 
         Public Overrides Function Save(ByVal documentFlowResponseType As Fundamentals.Model.DocumentFlowResponseType) As Integer
             Dim request As New Provider.Request
+            request.Parameters.Add("documentFlowResponseType", documentFlowResponseType.ToXmlString())
             Dim response As Provider.Response = WebServiceProvider.Execute(Job.SaveDocumentFlowResponseType, request)
             If response.ServerReturnedNull Then
                 Return 0
