@@ -104,7 +104,7 @@ Public Class DocumentType
   End Function
 
   Public Overrides Function LoadAllAllowed(Optional loadDocumentStatuses As Boolean = True) As GartaNiaObjectList(Of Model.DocumentType)
-    If CacheExists Then Return SharedOfflineProvider.DocumentType.LoadAllAllowed(True)
+    If CacheExists Then Return SharedOfflineProvider.DocumentType.LoadAllAllowed(loadDocumentStatuses)
 
     Dim all = LoadAll()
 
