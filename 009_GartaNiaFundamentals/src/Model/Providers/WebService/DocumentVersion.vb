@@ -62,11 +62,15 @@ Public Class DocumentVersion
     If safeProvider Is Nothing Then
       safeProvider = WebServiceProvider
     End If
-    Dim resp As Provider.Response = safeProvider.Execute(Job.DocumentVersion_LoadActive, request)
-    If safeProvider IsNot Nothing Then
-      safeProvider.Dispose()
-    End If
-    safeProvider = Nothing
+    Dim resp As Provider.Response = Nothing
+    Try
+      resp = safeProvider.Execute(Job.DocumentVersion_LoadActive, request)
+    Finally
+      If safeProvider IsNot Nothing Then
+        safeProvider.Dispose()
+      End If
+      safeProvider = Nothing
+    End Try
 
     If resp.ServerReturnedNull Then Return Nothing
     ' Parsing uses the long-lived Provider, not the clone released above, so the returned version
@@ -176,6 +180,11 @@ Public Class DocumentVersion
     request.Parameters.Add("signingType", CInt(signingType))
     Dim resp As Provider.Response = WebServiceProvider.Execute(Job.DocumentVersion_SaveCertifiedBySigning, request)
 
+    If resp.ServerReturnedNull Then
+      Return 0
+    End If
+
+    Return CInt(resp.ToString)
   End Function
 
   Public Overrides Function Save(documentVersion As Model.DocumentVersion) As Integer
