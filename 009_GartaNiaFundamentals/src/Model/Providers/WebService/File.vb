@@ -161,13 +161,16 @@ Public Class File
         If serviceProvider Is Nothing Then
             serviceProvider = WebServiceProvider
         End If
-        Dim response As Providers.WebService.Provider.Response = serviceProvider.Execute(Job.LoadFileById, request)
-
-        ' The provider is disposed before the reply is parsed. The parsing below uses Me.Provider,
-        ' not the disposed instance.
-        If serviceProvider IsNot Nothing Then
-            serviceProvider.Dispose()
-        End If
+        Dim response As Providers.WebService.Provider.Response = Nothing
+        Try
+            response = serviceProvider.Execute(Job.LoadFileById, request)
+        Finally
+            ' The provider is disposed before the reply is parsed. The parsing below uses Me.Provider,
+            ' not the disposed instance.
+            If serviceProvider IsNot Nothing Then
+                serviceProvider.Dispose()
+            End If
+        End Try
 
         serviceProvider = Nothing
 
