@@ -41,7 +41,9 @@ Public Class GartaniaTracking
     Public Overrides Function Save(ByVal gartaniaTracking As Model.Diagnostics.GartaniaTracking) As Integer
         Dim request As Provider.Request = New Provider.Request()
         request.Parameters.Add("gartaniaTracking", gartaniaTracking.ToXmlString())
-        WebServiceProvider.Execute(Enums.Job.Save_GartaniaTrackings_10202001, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.Save_GartaniaTrackings_10202001, request)
+        If response.ServerReturnedNull = True Then Return 0
+        Return CInt(response.ToString())
     End Function
 
     ''' <summary>
