@@ -152,8 +152,12 @@ Namespace Model.Providers.WebService
       Dim svc = Me.WebServiceProvider.Clone()
       ' If Clone gives Nothing, the call falls back to the shared provider.
       If (svc Is Nothing) Then svc = Me.WebServiceProvider
-      Dim res = svc.Execute(Enums.Job.LoadMostRecentlyUsedDocumentsAndFiles, getParams)
-      If (svc IsNot Nothing) Then svc.Dispose()
+      Dim res As Provider.Response = Nothing
+      Try
+        res = svc.Execute(Enums.Job.LoadMostRecentlyUsedDocumentsAndFiles, getParams)
+      Finally
+        If (svc IsNot Nothing) Then svc.Dispose()
+      End Try
       svc = Nothing
       If (res.ServerReturnedNull) Then
         Return Nothing
@@ -172,8 +176,12 @@ Namespace Model.Providers.WebService
       ' Same clone, execute and dispose order as LoadMostRecentlyUsedDocumentsAndFiles.
       Dim svc = Me.WebServiceProvider.Clone()
       If (svc Is Nothing) Then svc = Me.WebServiceProvider
-      Dim res = svc.Execute(Enums.Job.LoadMostRecentlyUsedDocuments, getParams)
-      If (svc IsNot Nothing) Then svc.Dispose()
+      Dim res As Provider.Response = Nothing
+      Try
+        res = svc.Execute(Enums.Job.LoadMostRecentlyUsedDocuments, getParams)
+      Finally
+        If (svc IsNot Nothing) Then svc.Dispose()
+      End Try
       svc = Nothing
       If (res.ServerReturnedNull) Then
         Return Nothing
