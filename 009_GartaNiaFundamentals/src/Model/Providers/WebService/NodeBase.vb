@@ -268,6 +268,7 @@ Namespace Model.Providers.WebService
             ' This batch call is made even when every item was set aside, in which case it sends
             ' an empty list.
             Dim ReceivedObject As Provider.Response = WebServiceProvider.Execute(Enums.Job.NodeBase_MixedObjectsMove, TransmitObject)
+            If moveNodeList.Count > 0 AndAlso Not ReplySucceeded(ReceivedObject) Then Return False
 
             'The web service add back the files which could not be moved on the Server back in.
             'but for outlook the operation should be "all or none"
@@ -283,13 +284,14 @@ Namespace Model.Providers.WebService
                 TransmitObject.Parameters.Add("cultureName", cultureName)
                 TransmitObject.Parameters.Add("emailGroupType", CInt(emailGroupType))
                 ReceivedObject = WebServiceProvider.Execute(Enums.Job.NodeBase_MixedObjectsMove, TransmitObject)
+                If Not ReplySucceeded(ReceivedObject) Then Return False
                 ' The list is cleared so that the next request carries only the next document.
                 templist.Clear()
             Next
 
             ' ReceivedObject holds the reply to the last request sent. That is the last
             ' single-document move when any documents were set aside, and the batch move
-            ' otherwise. No earlier reply is checked.
+            ' otherwise. Earlier replies were checked as they came in.
             If ReceivedObject.ServerReturnedNull = True Then
                 Return Nothing
             Else
@@ -307,6 +309,14 @@ Namespace Model.Providers.WebService
                     Return False
                 End If
             End If
+        End Function
+
+        Private Function ReplySucceeded(ByVal reply As Provider.Response) As Boolean
+            If reply.ServerReturnedNull = True Then Return False
+            Dim text As String = reply.ToString
+            If String.IsNullOrEmpty(text) OrElse text.StartsWith("<exception>") = True Then Return False
+            Dim ret As Boolean = False
+            Return [Boolean].TryParse(text, ret) AndAlso ret
         End Function
 
         ''' <summary>
