@@ -209,6 +209,8 @@ Namespace Model.Providers.WebService
 					response = WebServiceProvider.Execute(Enums.Job.SendEmailTaskAssignedTo, request)
 				Case ReminderEmailType.TaskCompleted
 					response = WebServiceProvider.Execute(Enums.Job.SendEmailTaskCompleted, request)
+				Case Else
+					Return False
 			End Select
 
 			' This method checks for a reply starting with "<exception>" instead of
