@@ -55,7 +55,7 @@ Public Class EnvironmentStatistics
         Dim request As New Provider.Request()
         Dim result As Model.PerfomanceTest.SystemDisks = Nothing
         Dim debugInfo As String = String.Empty
-        Dim response As Provider.Response = WebServiceProvider.Execute(Job.SaveSystemDisks, request)
+        Dim response As Provider.Response = WebServiceProvider.Execute(Job.EnvironmentStatistics_SystemDisks_Load, request)
         If response.ServerReturnedNull Then Return Nothing
 
         ' A parse failure is logged to the server together with the debug text collected so far,
