@@ -101,7 +101,7 @@ Namespace Model.Providers.WebService
 			request.Parameters.Add("functionId", CInt(functionId))
 			request.Parameters.Add("documentId", CInt(documentId))
 
-			Dim response As Provider.Response = WebServiceProvider.Execute(Job.HasPermissionOnObject, request)
+			Dim response As Provider.Response = WebServiceProvider.Execute(Job.Permission_HasImplicitShortcutPermission, request)
 			If response.ServerReturnedNull Then
 				' No reply counts as no permission, the same as in the checks above.
 				Return False
