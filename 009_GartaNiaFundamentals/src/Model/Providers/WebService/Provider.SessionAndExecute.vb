@@ -500,7 +500,7 @@ Namespace Model.Providers.WebService
             ' outside that enum raise no event and leave the response as it is.
             If [Enum].GetNames(GetType(ServerExceptionType)).Select(Function(nm) nm.ToLower).Contains(exceptionHandler.ExceptionType.ToLower) Then
                 Dim serverException As ServerExceptionType = _
-                        CType([Enum].Parse(GetType(ServerExceptionType), exceptionHandler.ExceptionType), ServerExceptionType)
+                        CType([Enum].Parse(GetType(ServerExceptionType), exceptionHandler.ExceptionType, True), ServerExceptionType)
                 Dim message As String
                 If Not String.IsNullOrEmpty(exceptionHandler.MessageLong) Then
                     message = exceptionHandler.MessageLong
