@@ -86,7 +86,9 @@ Namespace Model.Providers.WebService
                 responseString = responseString.Replace(jobId_end, String.Empty)
 
                 Dim j As Integer
-                Integer.TryParse(r_Job, j)
+                If Integer.TryParse(r_Job, j) Then
+                    responseJob = CType(j, Job)
+                End If
             End If
         End Sub
 
