@@ -151,6 +151,7 @@ Namespace Model.Providers.WebService
                     , Job.CreateNewEventSecurityCheckIn _
                     , Job.EventCreateKrankmeldungEinesKindes _
                     , Job.ESCIDOCCreateContent _
+                    , Job.ESCIDOCDeleteContent _
                     , Job.IncreaseProtocolCounter _
                     , Job.EventCreateCustomSecurityEvent _
                     , Job.ESCIDOCUpdateContent _
