@@ -1076,6 +1076,7 @@ Namespace Model.Providers.WebService
 					Dim exceptionString As String =
 						"Response for the wrong Job is returned! Request Job is '" & jobStr & "', response Job is '" &
 						responseJobStr & "'."
+					Throw New InvalidOperationException(exceptionString)
 				End If
 			End Sub
 		End Class
