@@ -96,7 +96,13 @@ Namespace Model.Providers.WebService
             request.Parameters.Add("logEntryId", logEntryId)
             request.Parameters.Add("entryData", entryData)
 
-            WebServiceProvider.Execute(Job.UpdateLogEntry, request)
+            Dim response As Model.Providers.WebService.Provider.Response = WebServiceProvider.Execute(Job.UpdateLogEntry, request)
+
+            If response.ServerReturnedNull Then
+                Return 0
+            Else
+                Return CInt(response.ToString)
+            End If
         End Function
 
         Public Overrides Function LoadBySubscriptionId(subscriptionId As Integer, loadOwnRecords As Boolean) As GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.Log.LogEntry)
