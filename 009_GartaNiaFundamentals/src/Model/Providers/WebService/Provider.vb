@@ -86,7 +86,6 @@ Namespace Model.Providers.WebService
         Private Property IsClone As Boolean
         Public Function Clone() As Provider
             Dim session As GartaNia.Fundamentals.Model.Session.WebServiceSession = GartaNia.Fundamentals.Model.Session.WebServiceSession.Create()
-            Me._Session = session
             ' The clone gets a newly created session, then copies its values from this provider.
             Dim clonedProvider As Provider = Create(session, isClone:=True)
             clonedProvider.CopyValues(Me)
