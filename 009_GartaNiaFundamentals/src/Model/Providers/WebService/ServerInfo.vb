@@ -571,6 +571,7 @@ Namespace Model.Providers.WebService.Signing
     Public Overrides Function LoadBySimpleSearch(searchText As String, recordIdString As String) As GartaNiaObjectList(Of Model.Signing.Envelope)
       Dim request As New Provider.Request
       request.Parameters.Add("searchText", searchText)
+      request.Parameters.Add("recordIdString", recordIdString)
       Dim response As Provider.Response = WebServiceProvider.Execute(10685014, request)
       If response.ServerReturnedNull Then Return Nothing
       Dim result As New GartaNiaObjectList(Of Model.Signing.Envelope)
