@@ -557,6 +557,7 @@ Namespace Model.Providers.WebService
         Public Overrides Function LoadCpr(ByVal userId As Integer, ByVal logViewCpr As Boolean) As String
             Dim request As New Provider.Request
             request.Parameters.Add("userId", userId)
+            request.Parameters.Add("logViewCpr", logViewCpr)
 
             Dim response As Provider.Response = WebServiceProvider.Execute(Job.User_LoadCpr, request)
             Return response.ToString
