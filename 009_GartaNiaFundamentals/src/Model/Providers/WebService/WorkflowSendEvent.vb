@@ -27,7 +27,11 @@ Namespace Model.Providers.Webservice
             request.Parameters.Add("approverId", approverId)
             request.Parameters.Add("approverName", approverName)
 
-            WebServiceProvider.Execute(GartaNia.Fundamentals.Enums.Job.AddEventToWorkflowSendEventQueue, request)
+            Dim response As Model.Providers.WebService.Provider.Response = WebServiceProvider.Execute(GartaNia.Fundamentals.Enums.Job.AddEventToWorkflowSendEventQueue, request)
+            If response.ServerReturnedNull Then
+                Return 0
+            End If
+            Return CInt(response.ToString)
 
         End Function
 
