@@ -419,7 +419,7 @@ Namespace Model
         ''' not.
         ''' </summary>
         Private Shared Function IsMatchOperation(ByVal inputString As String, ByVal operation As String, ByVal index As Integer) As Boolean
-            If index >= (inputString.Length - operation.Length) Then Return False
+            If index > (inputString.Length - operation.Length) Then Return False
             If inputString.Length < operation.Length Then Return False
 
             If inputString.Substring(index, operation.Length).ToLower() <> operation Then Return False
