@@ -71,7 +71,8 @@ Public Class SearchFilter : Inherits GartaNia.Fundamentals.Model.GartaNiaObject
             NoiseWords = New List(Of String)
             Dim noiseList As DtSearchNoiseList
             For Each noiseList In noiseLists
-                NoiseWords.AddRange(NoiseStringToWords(noiseList.NoiseList))
+                Dim words As List(Of String) = NoiseStringToWords(noiseList.NoiseList)
+                If words IsNot Nothing Then NoiseWords.AddRange(words)
             Next
         Else
             NoiseWords = Nothing
@@ -212,12 +213,13 @@ Public Class SearchFilter : Inherits GartaNia.Fundamentals.Model.GartaNiaObject
                     ' A connector is never added after the last item or when the text already ends
                     ' in "and". A trailing connector left by skipped later items is removed by the
                     ' final trim.
-                    If index <> _SearchFilterItems.Count - 1 AndAlso result.Length > 0 AndAlso Not result.Trim.EndsWith(" and ".Trim) Then
+                    If index <> _SearchFilterItems.Count - 1 AndAlso result.Length > 0 AndAlso Not (" " & result.Trim).EndsWith(" and") Then
                         result = result & " and "
                     End If
                 End If
             Next
-            result = result.Trim(" and ".ToCharArray)
+            result = result.Trim
+            If result.EndsWith(" and") Then result = result.Substring(0, result.Length - 4).Trim
         End If
         Return result
     End Function
