@@ -92,6 +92,7 @@ Namespace Model.SearchFilter
 
       Dim element As XmlElement = MyBase.ToXml(parentElement)
 
+      SetAttribute(element, "archivingaction", Me.ArchivingAction)
       SetAttribute(element, "archivingActionString", Me.ArchivingActionString)
       SetAttribute(element, "removable", Me.Removable)
       SetAttribute(element, "filterPosition", Me.FilterPosition)
