@@ -216,8 +216,8 @@ Public Class SearchFilterDate
                                    currentElement.Attributes.Item("endCheck") IsNot Nothing Then
 
                                     ' Any failure while reading the dates is swallowed, and a date
-                                    ' set before the failure is kept. An empty startDate or
-                                    ' endDate both become Date.MinValue.
+                                    ' set before the failure is kept. An empty startDate becomes
+                                    ' Date.MinValue and an empty endDate the open maximum.
                                     Try
                                         If Not String.IsNullOrEmpty(GetString(currentElement, "startDate")) Then
                                             .StartDate = GetDate(currentElement, "startDate")
@@ -228,7 +228,7 @@ Public Class SearchFilterDate
                                         If Not String.IsNullOrEmpty(GetString(currentElement, "endDate")) Then
                                             .EndDate = GetDate(currentElement, "endDate")
                                         Else
-                                            .EndDate = Date.MinValue
+                                            .EndDate = Model.CustomTimePeriod.DateMaxValue
                                         End If
                                     Catch ex As Exception
 
@@ -300,7 +300,7 @@ Public Class SearchFilterDate
                         If Not String.IsNullOrEmpty(GetString(currentElement, "endDate")) Then
                             .EndDate = GetDate(currentElement, "endDate")
                         Else
-                            .EndDate = Date.MinValue
+                            .EndDate = Model.CustomTimePeriod.DateMaxValue
                         End If
                     Catch ex As Exception
 
