@@ -81,10 +81,8 @@ Namespace Model.SearchFilter
       ' unset.
       If currentElement.HasAttribute("undefined") = True AndAlso SerializableObject.GetBoolean(currentElement, "undefined") = True Then
         retVal.Checked = Nothing
-        Return retVal
-      End If
-      ' Without this attribute, Checked keeps the value the constructor gave it.
-      If currentElement.HasAttribute("checked") = True Then
+        ' Without this attribute, Checked keeps the value the constructor gave it.
+      ElseIf currentElement.HasAttribute("checked") = True Then
         retVal.Checked = SerializableObject.GetBoolean(currentElement, "checked")
       End If
 
