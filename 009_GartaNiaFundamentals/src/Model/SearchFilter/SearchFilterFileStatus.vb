@@ -110,8 +110,8 @@ Public Class SearchFilterFileStatus
           Return Nothing
         Else
           For Each fileStatus As FileStatus In _FileStatusList
-            ' Statuses are appended with no separator between them.
-            value &= fileStatus.Status
+            ' Statuses are joined with "; " and keep a trailing separator.
+            value &= fileStatus.Status & "; "
           Next
         End If
 
