@@ -102,6 +102,7 @@ Public Class SearchFilterHasAttachment
   Public Overrides Function toXml(ByVal parentElement As XmlElement) As XmlElement
 
     Dim currentElement As XmlElement = MyBase.ToXml(parentElement)
+    setAttribute(currentElement, "archivingaction", Me.ArchivingAction)
     setAttribute(currentElement, "archivingActionString", ArchivingActionString)
 		setAttribute(currentElement, "removable", Me.Removable)
 		setAttribute(currentElement, "filterPosition", Me.FilterPosition)
@@ -119,7 +120,7 @@ Public Class SearchFilterHasAttachment
     Dim item As New SearchFilterHasAttachment(provider)
 
     ' ArchivingAction is read from the lowercase attribute archivingaction when present. toXml
-    ' writes only archivingActionString, removable and filterPosition.
+    ' writes archivingaction, archivingActionString, removable and filterPosition.
     If currentElement.Attributes("archivingaction") IsNot Nothing Then item.ArchivingAction = getInteger(currentElement, "archivingaction")
     If currentElement.Attributes("removable") IsNot Nothing Then item.Removable = getBoolean(currentElement, "removable")
     If currentElement.Attributes("filterPosition") IsNot Nothing Then item.FilterPosition = getInteger(currentElement, "filterPosition")
