@@ -263,7 +263,9 @@ Namespace Model.SearchFilter
                 'check if we have double or not
                 If values.Length > 1 Then
                     'we have double will take integer part
-                    result.IntegerPart = Math.Abs(CType(values(0), Integer))
+                    Dim integerPart As Double
+                    Double.TryParse(values(0), Globalization.NumberStyles.Integer, Globalization.CultureInfo.InvariantCulture, integerPart)
+                    result.IntegerPart = CInt(Math.Min(Math.Abs(integerPart), Integer.MaxValue - 1))
                     'fraction part convert string to double and take fraction part
                     Dim fractionPartString As String = values(1)
                     Dim fractionPart As Double
@@ -357,23 +359,23 @@ Namespace Model.SearchFilter
                 End If
             ElseIf fieldType = BaseFieldType.Double OrElse fieldType = BaseFieldType.Euro Then
                 ' doubles
-                If firstNumberInfo.IntegerPart > 0 AndAlso firstNumberInfo.IsNegative = False AndAlso secondNumberInfo.IntegerPart > 0 AndAlso secondNumberInfo.IsNegative = False AndAlso firstNumberInfo.IntegerPart <> secondNumberInfo.IntegerPart AndAlso Math.Abs(secondNumberInfo.IntegerPart - firstNumberInfo.IntegerPart) <> 1 Then
+                If firstNumberInfo.IntegerPart >= 0 AndAlso firstNumberInfo.IsNegative = False AndAlso secondNumberInfo.IntegerPart >= 0 AndAlso secondNumberInfo.IsNegative = False AndAlso firstNumberInfo.IntegerPart <> secondNumberInfo.IntegerPart AndAlso Math.Abs(secondNumberInfo.IntegerPart - firstNumberInfo.IntegerPart) <> 1 Then
                     GetKingsOfNumbers = SearchFilterConstants.KindsOfNumbers.Double_First_Positive_Second_Positive_Integer_Different
-                ElseIf firstNumberInfo.IntegerPart > 0 AndAlso firstNumberInfo.IsNegative = False AndAlso secondNumberInfo.IntegerPart > 0 AndAlso secondNumberInfo.IsNegative = False AndAlso secondNumberInfo.IntegerPart - firstNumberInfo.IntegerPart = 1 Then
+                ElseIf firstNumberInfo.IntegerPart >= 0 AndAlso firstNumberInfo.IsNegative = False AndAlso secondNumberInfo.IntegerPart >= 0 AndAlso secondNumberInfo.IsNegative = False AndAlso secondNumberInfo.IntegerPart - firstNumberInfo.IntegerPart = 1 Then
                     GetKingsOfNumbers = SearchFilterConstants.KindsOfNumbers.Double_First_Positive_Second_Positive_Integer_DiffersByOne
-                ElseIf firstNumberInfo.IntegerPart > 0 AndAlso firstNumberInfo.IsNegative = False AndAlso secondNumberInfo.IntegerPart > 0 AndAlso secondNumberInfo.IsNegative = False AndAlso secondNumberInfo.IntegerPart = firstNumberInfo.IntegerPart AndAlso firstNumberInfo.FractionPart <> secondNumberInfo.FractionPart Then
+                ElseIf firstNumberInfo.IntegerPart >= 0 AndAlso firstNumberInfo.IsNegative = False AndAlso secondNumberInfo.IntegerPart >= 0 AndAlso secondNumberInfo.IsNegative = False AndAlso secondNumberInfo.IntegerPart = firstNumberInfo.IntegerPart AndAlso firstNumberInfo.FractionPart <> secondNumberInfo.FractionPart Then
                     GetKingsOfNumbers = SearchFilterConstants.KindsOfNumbers.Double_First_Positive_Second_Positive_Integer_Same_Different_Fraction
                 ElseIf firstNumberInfo.IntegerPart > 0 AndAlso firstNumberInfo.IsNegative = True AndAlso secondNumberInfo.IntegerPart > 0 AndAlso secondNumberInfo.IsNegative = False Then
                     GetKingsOfNumbers = SearchFilterConstants.KindsOfNumbers.Double_First_Negative_Second_Positive
-                ElseIf firstNumberInfo.IntegerPart > 0 AndAlso firstNumberInfo.IsNegative = True AndAlso secondNumberInfo.IntegerPart = 0 Then
+                ElseIf firstNumberInfo.IntegerPart > 0 AndAlso firstNumberInfo.IsNegative = True AndAlso secondNumberInfo.IntegerPart = 0 AndAlso secondNumberInfo.IsNegative = False Then
                     GetKingsOfNumbers = SearchFilterConstants.KindsOfNumbers.Double_First_Negative_Second_Positive_Second_HasInteger_Zero
                 ElseIf firstNumberInfo.IntegerPart = 0 AndAlso firstNumberInfo.IsNegative = True AndAlso secondNumberInfo.IntegerPart = 0 AndAlso secondNumberInfo.IsNegative = False Then
                     GetKingsOfNumbers = SearchFilterConstants.KindsOfNumbers.Double_First_Negative_Second_Positive_Integers_Zero
                 ElseIf firstNumberInfo.IntegerPart = 0 AndAlso firstNumberInfo.IsNegative = True AndAlso secondNumberInfo.IntegerPart > 0 AndAlso secondNumberInfo.IsNegative = False Then
                     GetKingsOfNumbers = SearchFilterConstants.KindsOfNumbers.Double_First_Negative_Second_Positive_First_HasInteger_Zero
-                ElseIf firstNumberInfo.IntegerPart > 0 AndAlso firstNumberInfo.IsNegative = True AndAlso secondNumberInfo.IntegerPart > 0 AndAlso secondNumberInfo.IsNegative = True AndAlso Math.Abs(secondNumberInfo.IntegerPart - firstNumberInfo.IntegerPart) <> 1 Then
+                ElseIf firstNumberInfo.IntegerPart > 0 AndAlso firstNumberInfo.IsNegative = True AndAlso secondNumberInfo.IntegerPart >= 0 AndAlso secondNumberInfo.IsNegative = True AndAlso firstNumberInfo.IntegerPart <> secondNumberInfo.IntegerPart AndAlso Math.Abs(secondNumberInfo.IntegerPart - firstNumberInfo.IntegerPart) <> 1 Then
                     GetKingsOfNumbers = SearchFilterConstants.KindsOfNumbers.Double_First_Negative_Second_Negative_Integer_Different
-                ElseIf firstNumberInfo.IntegerPart > 0 AndAlso firstNumberInfo.IsNegative = True AndAlso secondNumberInfo.IntegerPart > 0 AndAlso secondNumberInfo.IsNegative = True AndAlso Math.Abs(secondNumberInfo.IntegerPart - firstNumberInfo.IntegerPart) = 1 Then
+                ElseIf firstNumberInfo.IntegerPart > 0 AndAlso firstNumberInfo.IsNegative = True AndAlso secondNumberInfo.IntegerPart >= 0 AndAlso secondNumberInfo.IsNegative = True AndAlso Math.Abs(secondNumberInfo.IntegerPart - firstNumberInfo.IntegerPart) = 1 Then
                     GetKingsOfNumbers = SearchFilterConstants.KindsOfNumbers.Double_First_Negative_Second_Negative_Integer_DiffersByOne
                 ElseIf firstNumberInfo.IntegerPart >= 0 AndAlso firstNumberInfo.IsNegative = True AndAlso secondNumberInfo.IntegerPart >= 0 AndAlso secondNumberInfo.IsNegative = True AndAlso secondNumberInfo.IntegerPart = firstNumberInfo.IntegerPart AndAlso firstNumberInfo.FractionPart <> secondNumberInfo.FractionPart Then
                     GetKingsOfNumbers = SearchFilterConstants.KindsOfNumbers.Double_First_Negative_Second_Negative_Integer_Same_Different_Fraction
@@ -579,9 +581,9 @@ Namespace Model.SearchFilter
                     strBuilder.Append("(")
                     strBuilder.Append("(")
                     strBuilder.Append(fieldInteger & " contains ")
-                    ' When the integer part is 1, the whole range becomes "0~~1" rather than
-                    ' "0~~0". The fractional term that follows still ORs in.
-                    strBuilder.Append("0~~" & If(firstNumberInfo.IntegerPart > 1, (firstNumberInfo.IntegerPart - 1).ToString, "1"))
+                    ' When the integer part is 1, the whole range is "0~~0". The fractional term
+                    ' that follows still ORs in.
+                    strBuilder.Append("0~~" & If(firstNumberInfo.IntegerPart > 1, (firstNumberInfo.IntegerPart - 1).ToString, "0"))
                     strBuilder.Append(")")
 
                     strBuilder.Append(" or ")
@@ -612,7 +614,7 @@ Namespace Model.SearchFilter
                     strBuilder.Append("(")
                     strBuilder.Append("(")
                     strBuilder.Append(fieldInteger & " contains ")
-                    strBuilder.Append("0~~" & If(secondNumberInfo.IntegerPart > 1, (secondNumberInfo.IntegerPart - 1).ToString, "1"))
+                    strBuilder.Append("0~~" & If(secondNumberInfo.IntegerPart > 1, (secondNumberInfo.IntegerPart - 1).ToString, "0"))
                     strBuilder.Append(")")
 
                     strBuilder.Append(" or ")
@@ -646,7 +648,7 @@ Namespace Model.SearchFilter
                     strBuilder.Append("(")
                     strBuilder.Append("(")
                     strBuilder.Append(fieldInteger & " contains ")
-                    strBuilder.Append("0~~" & If(firstNumberInfo.IntegerPart > 1, (firstNumberInfo.IntegerPart - 1).ToString, "1"))
+                    strBuilder.Append("0~~" & If(firstNumberInfo.IntegerPart > 1, (firstNumberInfo.IntegerPart - 1).ToString, "0"))
                     strBuilder.Append(")")
 
                     strBuilder.Append(" or ")
