@@ -166,7 +166,7 @@ Namespace Model.SearchFilter
 
 						Case BaseFieldType.Integer, BaseFieldType.Decimal
 							Dim values = CType(FieldDictionary(fld), GartaNiaObjectList(Of String))
-							If Not String.IsNullOrEmpty(values(0)) OrElse Not String.IsNullOrEmpty(values(1)) Then
+							If values IsNot Nothing AndAlso (Not String.IsNullOrEmpty(values(0)) OrElse Not String.IsNullOrEmpty(values(1))) Then
 								value = "(" & GetSearchString(values(0), values(1), fld.Name.ToLower, fld.Type, False) & ")"
 
 								matchSearch &= value & " and "
@@ -191,7 +191,7 @@ Namespace Model.SearchFilter
 									Next
 								End If
 
-								value = Model.Search.ProcessExpression(value, fld.Name.ToLower, SearchFilter.NoiseWords)
+								value = Model.Search.ProcessExpression(value, fld.Name.ToLower, noiseWords)
 								value = value.Trim(" and ".ToCharArray)
 								matchSearch &= value & " and "
 							End If
@@ -282,10 +282,10 @@ Namespace Model.SearchFilter
 								If (startDate < Fundamentals.General.MIN_DATE OrElse Not datePeriod.StartCheck) Then
 									startDate = Fundamentals.General.MIN_DATE
 								End If
-								If (endDate < Fundamentals.General.MIN_DATE) Then
-									endDate = Fundamentals.General.MIN_DATE
-								ElseIf Not datePeriod.EndCheck Then
+								If Not datePeriod.EndCheck Then
 									endDate = Fundamentals.General.MAX_DATE
+								ElseIf (endDate < Fundamentals.General.MIN_DATE) Then
+									endDate = Fundamentals.General.MIN_DATE
 								End If
 								' startDate and endDate are Date values already copied, so
 								' whatever ChangeDates does to datePeriod does not reach the
@@ -317,7 +317,7 @@ Namespace Model.SearchFilter
 							Dim list = CType(FieldDictionary(fld), GartaNiaDictionary(Of String, Part.Part))
 							Dim partValuesList As String = String.Empty
 							Dim partName As String
-							For Each prt In list.Values
+							For Each prt In If(list, New GartaNiaDictionary(Of String, Part.Part)).Values
 								If prt.PartTableId = TableId.Contact Then
 									partName = "{0}_contact"
 								ElseIf prt.PartTableId = TableId.Company Then
@@ -414,13 +414,15 @@ Namespace Model.SearchFilter
 					' Every field gets an entry even when its value is empty. Only inactive date
 					' fields are left out.
 					name = fld.Name.ToString
+					value = String.Empty
+					endValue = String.Empty
 
 					Select Case fld.Type
 						Case BaseFieldType.Integer, BaseFieldType.Decimal
 							Dim range = CType(FieldDictionary(fld), GartaNiaObjectList(Of String))
 
-							value = range(0)
-							endValue = range(1)
+							value = If(range Is Nothing, String.Empty, range(0))
+							endValue = If(range Is Nothing, String.Empty, range(1))
 						Case BaseFieldType.UnicodeText, BaseFieldType.MultiLineText
 							value = CStr(FieldDictionary(fld))
 							endValue = String.Empty
@@ -477,10 +479,10 @@ Namespace Model.SearchFilter
 								If (startDate < Fundamentals.General.MIN_DATE OrElse Not datePeriod.StartCheck) Then
 									startDate = Fundamentals.General.MIN_DATE
 								End If
-								If (endDate < Fundamentals.General.MIN_DATE) Then
-									endDate = Fundamentals.General.MIN_DATE
-								ElseIf Not datePeriod.EndCheck Then
+								If Not datePeriod.EndCheck Then
 									endDate = Fundamentals.General.MAX_DATE
+								ElseIf (endDate < Fundamentals.General.MIN_DATE) Then
+									endDate = Fundamentals.General.MIN_DATE
 								End If
 								SearchFilterDate.ChangeDates(datePeriod)
 
@@ -519,7 +521,7 @@ Namespace Model.SearchFilter
 							Dim partsDictionary = CType(FieldDictionary(fld), GartaNiaDictionary(Of String, Part.Part))
 							Dim partString As String = String.Empty
 
-							For Each prt As Part.Part In partsDictionary.Values
+							For Each prt As Part.Part In If(partsDictionary, New GartaNiaDictionary(Of String, Part.Part)).Values
 								partString &= prt.DisplayName & "; "
 							Next
 
