@@ -88,7 +88,7 @@ Public Class SearchFilterFileStatus
         ' parenthesis of the last term, so only the trailing " or " is removed. Ids 3 and 5 give
         ' "((fielddata_status contains (3~~3)) or (fielddata_status contains (5~~5)))".
         statusString = statusString.Trim(" or ".ToCharArray())
-        statusString = "(" & statusString & ")"
+        If statusString.Length > 0 Then statusString = "(" & statusString & ")"
 
       End If
 

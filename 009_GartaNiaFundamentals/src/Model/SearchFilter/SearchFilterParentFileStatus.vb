@@ -78,7 +78,7 @@ Namespace Model.SearchFilter
                         ' For example, ids 2 and 5 give "((fielddata_parentfilestatus contains
                         ' (2~~2)) or (fielddata_parentfilestatus contains (5~~5)))".
                         str = str.Trim(" or ".ToCharArray())
-                        str = "(" & str & ")"
+                        If str.Length > 0 Then str = "(" & str & ")"
 
                     End If
                 End If
