@@ -4,7 +4,7 @@ Namespace Model.SearchFilter
 
   ''' <summary>
   ''' Search filter on the account field. It holds one free-typed text, and the filter is empty when
-  ''' IsEmpty says so.
+  ''' IsEmpty says so or the text holds only spaces.
   ''' </summary>
   Public Class SearchFilterTextAccount
     Inherits SearchFilterText
@@ -35,7 +35,7 @@ Namespace Model.SearchFilter
     ''' +++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
     Public Overrides ReadOnly Property ToFilter(ByVal skipXFilter As Boolean, ByVal noiseWords As List(Of String)) As String
       Get
-        If Me.IsEmpty Then
+        If Me.IsEmpty OrElse Text.Trim.Length = 0 Then
           Return String.Empty
         Else
           ' Text is trimmed and inserted as typed, so " acme " gives "(account contains acme)".
