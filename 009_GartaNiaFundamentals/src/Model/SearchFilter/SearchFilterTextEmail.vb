@@ -35,7 +35,7 @@ Namespace Model.SearchFilter
     ''' +++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
     Public Overrides ReadOnly Property ToFilter(ByVal skipXFilter As Boolean, ByVal noiseWords As List(Of String)) As String
       Get
-        If Me.IsEmpty Then
+        If Me.IsEmpty OrElse Text.Trim.Length = 0 Then
           Return String.Empty
         Else
           ' Text is trimmed and inserted as typed, so " info@x " gives "(email contains info@x)".
