@@ -54,8 +54,7 @@ Namespace Model.Setting
         If settingsList IsNot Nothing Then
           Dim count As Integer = 0
           For Each searchResultTemp As Setting In settingsList
-            If searchResultTemp IsNot Nothing Then
-              _Settings.Contains(searchResultTemp)
+            If searchResultTemp IsNot Nothing AndAlso Not _Settings.Contains(searchResultTemp) Then
               _Settings.Add(searchResultTemp)
 
               count += 1
