@@ -388,7 +388,7 @@ Namespace Model.Setting
             If Not _GetUseTemplateRolePermissionsAction.HasValue Then
                 Dim stvAllSettings = CType(Settings.AllSettings(SettingEnum.UseTemplateRolePermissionsAction).Value, DropDownValueNew)
                 Dim selectedDropDownItemNew As SettingDropDownItemNew = stvAllSettings(TypeSetting.UserSetting)
-                If selectedDropDownItemNew = SettingDropDownItemNew.No Then
+                If selectedDropDownItemNew = SettingDropDownItemNew.Yes Then
                     _GetUseTemplateRolePermissionsAction = True
                 Else
                     _GetUseTemplateRolePermissionsAction = False
