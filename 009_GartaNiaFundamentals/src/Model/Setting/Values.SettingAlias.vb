@@ -69,7 +69,7 @@ Namespace Model.Setting
                     Case SettingEnum.Notification_Email_TaskAssigned_CheckBoxDefault
                         Return "@Notification_Email_TaskAssigned_CheckBoxDefault"
                     Case SettingEnum.Notification_Email_StatusChanged_CheckBoxDefault
-                        Return "@Notification_Email_TaskAssigned_CheckBoxDefault"
+                        Return "@Notification_Email_StatusChanged_CheckBoxDefault"
                     Case SettingEnum.Document_opendocumentviaDoubleclick
                         Return "@Setting_DoubleClickDocument"
                     Case SettingEnum.Setting_LabelViewTime
@@ -950,9 +950,9 @@ Namespace Model.Setting
                     Case SettingEnum.OpenIdLogin
                         Return "@Settings_MsIdentLogin"
                     Case SettingEnum.OpenID_TenantID
-                        Return "ClientId"
-                    Case SettingEnum.OpenID_ClientID
                         Return "TenantId"
+                    Case SettingEnum.OpenID_ClientID
+                        Return "ClientId"
                     Case SettingEnum.OpenID_ClientSecret
                         Return "Adobe API PrivateKey"
                     Case SettingEnum.AzureOpenAIDeployment
