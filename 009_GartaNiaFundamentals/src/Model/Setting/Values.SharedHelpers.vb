@@ -543,7 +543,7 @@ Partial Public Class Values
             exceptionMsg = ex.ToString
             Return result
         Finally
-            exceptionMsg = exceptionMsg.Trim()
+            If exceptionMsg IsNot Nothing Then exceptionMsg = exceptionMsg.Trim()
             ' The Finally block runs on every path, including the early returns and the Catch, so
             ' every non-empty message is logged under the same message id. The result stays False
             ' on every path that fails.
