@@ -1406,10 +1406,12 @@ Namespace Model
         Public Shared Sub ReloadSettings(userPreferences As GartaNia.Fundamentals.Model.Preferences.ApplicationUserPreferences)
             ' This assigns a new dictionary instead of clearing the old one, so code still holding
             ' the previous dictionary keeps its entries.
-            _AllSettings = New GartaNiaDictionary(Of SettingEnum, Setting.Setting)
-            Setting.Value.LoadNew(SharedProvider, userPreferences)
-            'this is only for Unit Test, in real work is execute in LoadNew
-            If _AllSettings Is Nothing Then _AllSettings = New GartaNiaDictionary(Of SettingEnum, Setting.Setting)
+            SyncLock _AllSettingsLockObject
+                _AllSettings = New GartaNiaDictionary(Of SettingEnum, Setting.Setting)
+                Setting.Value.LoadNew(SharedProvider, userPreferences)
+                'this is only for Unit Test, in real work is execute in LoadNew
+                If _AllSettings Is Nothing Then _AllSettings = New GartaNiaDictionary(Of SettingEnum, Setting.Setting)
+            End SyncLock
             Setting.Values.ClearResultOfLazyLoading()
             Debug_TrackClearOrReloadSettings("ReloadSettings")
         End Sub
@@ -1910,7 +1912,7 @@ Namespace Model
                 If String.IsNullOrEmpty(desktop) Or IO.Directory.Exists(desktop) = False Then Return False
                 Dim fileName As String = IO.Path.Combine(desktop, Date.Today.ToString("ddMMyy") & "_Settings.txt")
                 Dim existsFile As Boolean = IO.File.Exists(fileName)
-                Dim firstLine As String = String.Format("~~~~~~~~~~~~~~~~~~~~~~~{0}~~~~~~~~~~~~~~~~~~~~~~~~", Date.Now.ToString("ddmMMyy HHmmss"))
+                Dim firstLine As String = String.Format("~~~~~~~~~~~~~~~~~~~~~~~{0}~~~~~~~~~~~~~~~~~~~~~~~~", Date.Now.ToString("ddMMyy HHmmss"))
                 Dim commonData As String = String.Empty
                 If Settings.AllSettings IsNot Nothing Then
                     commonData = String.Format("Count {0}, GuidAndDate: {1}", Settings.AllSettings.Count, Settings.AllSettings.DebugGuidAndTimeCreate)
