@@ -716,7 +716,7 @@ Public Class Envelope
       ' built.
       Me._Status = value
       If (Not Me.AvoidLocalizeStatusString) Then
-        Me.CombineStatusString()
+        Me._StatusString = Me.CombineStatusString()
       End If
     End Set
   End Property
@@ -741,9 +741,9 @@ Public Class Envelope
 
   Public Property StatusString() As String
     Get
-      ' The combined string is built on the first read while the field is empty, then cached. To
-      ' rebuild it after Status or SubStatus changes, set StatusString to Nothing or empty. With
-      ' AvoidLocalizeStatusString True, this returns whatever was assigned, possibly Nothing.
+      ' The combined string is built on the first read while the field is empty, then cached. The
+      ' Status and SubStatus setters rebuild it. With AvoidLocalizeStatusString True, this returns
+      ' whatever was assigned, possibly Nothing.
       If (String.IsNullOrEmpty(Me._StatusString)) AndAlso (Not Me.AvoidLocalizeStatusString) Then
         Me._StatusString = Me.CombineStatusString()
       End If
@@ -898,7 +898,7 @@ Public Class Envelope
       Me._SubStatus = value
       ' Has the same effect as the Status setter, so the two can be set in either order.
       If Not Me.AvoidLocalizeStatusString Then
-        Me.CombineStatusString()
+        Me._StatusString = Me.CombineStatusString()
       End If
     End Set
   End Property
