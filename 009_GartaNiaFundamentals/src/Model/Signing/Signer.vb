@@ -997,11 +997,11 @@ Namespace Model.Signing
         ' this point.
         Select Case .TableId
           Case TableId.xdContact, TableId.xdContactCase
-            If currentElement.Attributes("contact") IsNot Nothing Then
+            If currentElement("contact") IsNot Nothing Then
               .Contact = GartaNia.Fundamentals.Model.AddressBook.Contact.FromXml(provider, currentElement, "contact")
             End If
           Case TableId.xdUser
-            If currentElement.Attributes("user") IsNot Nothing Then
+            If currentElement("user") IsNot Nothing Then
               .User = GartaNia.Fundamentals.Model.Users.User.FromXml(provider, currentElement, "user")
             End If
         End Select
@@ -1172,10 +1172,10 @@ Namespace Model.Signing
                   For Each elevatedSigner As Signer In env.Signers(False)
                     If elevatedSigner IsNot Nothing AndAlso
                       Not String.IsNullOrEmpty(elevatedSigner.SignerEmail) Then
-                      ' The signer itself is skipped by SignerId. The comparison uses the stored
-                      ' SignerEmail of signer, not the trimmed signerEmail argument.
+                      ' The signer itself is skipped by SignerId. The comparison uses the trimmed
+                      ' signerEmail argument, not the stored SignerEmail of signer.
                       If (Not elevatedSigner.SignerId.Equals(signer.SignerId)) AndAlso
-                        (elevatedSigner.SignerEmail = signer.SignerEmail) Then
+                        (elevatedSigner.SignerEmail = signerEmail) Then
                         errorMsg = Fundamentals.Label.GetLabel("@ShouldBeUnique")
                         validationCompleted = False
                         Exit For
