@@ -281,6 +281,7 @@ Namespace Model.Signing
       SetAttribute(element, "signerRole", Me.SignerRoleCP)
       SetAttribute(element, "validationType", Me.ValidationType)
       SetAttribute(element, "digitalValidationType", Me.DigitalValidationType)
+      Return element
     End Function
 
     Public Overrides Function ToXml(parentElement As System.Xml.XmlElement) As System.Xml.XmlElement
@@ -305,6 +306,7 @@ Namespace Model.Signing
       SetAttribute(element, "signerRole", Me.SignerRoleCP)
       SetAttribute(element, "validationType", Me.ValidationType)
       SetAttribute(element, "digitalValidationType", Me.DigitalValidationType)
+      Return element
     End Function
 
     ''' <summary>
