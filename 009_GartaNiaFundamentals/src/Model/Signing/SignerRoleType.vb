@@ -78,6 +78,7 @@ Namespace Model.Signing
         SetAttribute(element, "languageId", Me.LanguageId)
         SetAttribute(element, "signingMessageId", Me.SigningMessageId)
       End If
+      Return element
     End Function
 
     ''' <summary>
