@@ -578,8 +578,8 @@ Namespace Model.Subscription
                         Dim user As Users.User = Nothing
                         If UserSubscription IsNot Nothing Then
                             user = Users.User.LoadById(Provider, UserSubscription.UserId, False, False)
+                            str.Append(UserSubscription.DebugGetString("    ", user))
                         End If
-                        str.Append(UserSubscription.DebugGetString("    ", user))
                         i += 1
                     Next
                     str.AppendLine()
