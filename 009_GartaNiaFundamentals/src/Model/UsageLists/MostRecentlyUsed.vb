@@ -218,9 +218,8 @@ Namespace Model.UsageLists
 		Public Property Locked As Boolean
 
 		Public Function ConvertToNode() As Nodes.File
-			' Reading File.Provider goes through the File getter, so this loads the file record
-			' when it is not already cached.
-			Dim fileNode As New Nodes.File(File.Provider)
+			' The node is created with the entry's own provider, so the file record is not loaded.
+			Dim fileNode As New Nodes.File(Provider)
 			fileNode.FileId = RecordId
 			fileNode.Parent = ParentId
 			fileNode.ParentNodeType = ParentType
