@@ -157,10 +157,14 @@ Namespace Model.UsageLists
 
 		Public ReadOnly Property MobileImage As Images
 			Get
-				' The flag is never reset. Once MobileImage has been read, every later read of
-				' Image on this instance also passes the lock state to GetImage.
+				' The flag is set only for this read, so later reads of Image on this instance do
+				' not pass the lock state to GetImage.
 				ForMobileApi = True
-				Return Image
+				Try
+					Return Image
+				Finally
+					ForMobileApi = False
+				End Try
 			End Get
 		End Property
 
