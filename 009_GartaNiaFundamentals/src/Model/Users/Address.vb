@@ -413,7 +413,7 @@ Public Class Address
         ret.ZipCode = SerializableObject.GetString(currentElement("zipCode"))
         ret.Description = SerializableObject.GetString(currentElement("description"))
 
-        ret.Synced = SerializableObject.GetBoolean(currentElement("synced"))
+        ret.Synced = SerializableObject.GetBoolean(currentElement, "synced")
 
         Return ret
     End Function
