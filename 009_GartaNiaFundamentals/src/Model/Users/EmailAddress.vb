@@ -306,15 +306,17 @@ Public Class EmailAddress
 
         Dim ret As GartaNiaObjectList(Of EmailAddress)
 
-        If clonedProvider IsNot Nothing Then
-            ret = clonedProvider.EmailAddress.LoadByParent(tableId, recordId, loadAddressType)
-        Else
-            ret = provider.EmailAddress.LoadByParent(tableId, recordId, loadAddressType)
-        End If
-
-        ' Smid den evt. clonede provider (1 stk. per kald).
-        If clonedProvider IsNot Nothing Then clonedProvider.Dispose()
-        clonedProvider = Nothing
+        Try
+            If clonedProvider IsNot Nothing Then
+                ret = clonedProvider.EmailAddress.LoadByParent(tableId, recordId, loadAddressType)
+            Else
+                ret = provider.EmailAddress.LoadByParent(tableId, recordId, loadAddressType)
+            End If
+        Finally
+            ' Smid den evt. clonede provider (1 stk. per kald).
+            If clonedProvider IsNot Nothing Then clonedProvider.Dispose()
+            clonedProvider = Nothing
+        End Try
 
         Return ret
     End Function
