@@ -164,8 +164,8 @@ Public Class Phone
                             result.PhoneNumber = GetString(currentElement, "phoneNumber")
                             result.PhoneTypeId = GetInteger(currentElement, "phoneTypeId")
                             result.Primary = GetBoolean(currentElement, "primary")
-                            If (xmlElement.HasAttribute("synced")) Then
-                                result.Synced = GetBoolean(xmlElement, "synced")
+                            If (currentElement.HasAttribute("synced")) Then
+                                result.Synced = GetBoolean(currentElement, "synced")
                             Else
                                 result.Synced = False
                             End If
