@@ -630,9 +630,12 @@ Namespace Model.Web
             .WebStyleSheetId = webSerializableObject.GetIntegerWithDefault(currentElement, "webStyleSheetId")}
         End Function
 
+        Private _ExportWebColorTypeList As GartaNiaObjectList(Of WebColorType)
+
         Public Function ExportToXml(ByVal provider As Provider, Optional currentXmlDocument As System.Xml.XmlDocument = Nothing, Optional ByRef webFileList As List(Of WebFile) = Nothing) As String
             'Exporting data for a given WebMenuDesign
             Dim webColorTypeList As New GartaNiaObjectList(Of WebColorType)
+            _ExportWebColorTypeList = webColorTypeList
             Dim xd As XmlDocument = New XmlDocument()
             Dim RootElement As XmlElement
             ' Only the top call creates the root element and a fresh file list. Nested calls from
@@ -1257,9 +1260,10 @@ Namespace Model.Web
                 ParentWebMenuDesignId = 0
                 'getting the areas that belong to the new draft
                 WebMenuDesignId = liveWebMenuDesignId
+                _WebPartAreaDesigns = Nothing
                 ' WebMenuDesignId was switched to the live id just above, before RemoveChildren
-                ' and Save. RemoveChildren deletes whatever areas and sides the cached list holds
-                ' at this point.
+                ' and Save. The cached list was dropped, so RemoveChildren deletes the areas and
+                ' sides stored under the live id.
                 RemoveChildren()
                 ' Clear leaves the list empty only briefly. The AddRange call reads the property,
                 ' and the getter reloads whatever is stored under the live id, because
@@ -1557,6 +1561,11 @@ Namespace Model.Web
                 If webMenuDesign.WebMenuDesignId <> WebMenuDesignId AndAlso webMenuDesign.ParentId = WebMenuDesignId Then
                     Dim xdf As XmlDocumentFragment = webMenuDesignXmlDocument.CreateDocumentFragment()
                     xdf.InnerXml = webMenuDesign.ExportToXml(Provider, webMenuDesignXmlDocument, webFileList)
+                    For Each webColorType As WebColorType In webMenuDesign._ExportWebColorTypeList
+                        If Not _ExportWebColorTypeList.ContainsId(webColorType.WebColorTypeId) Then
+                            _ExportWebColorTypeList.Add(webColorType)
+                        End If
+                    Next
                     Dim webMenuDesignElement As XmlElement = CType(xdf.FirstChild, XmlElement)
                     'Adding the package to the Xml element given as parameter
                     webMenuDesignXmlElement.AppendChild(webMenuDesignElement)
