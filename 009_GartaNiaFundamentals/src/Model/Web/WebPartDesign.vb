@@ -1002,9 +1002,9 @@ Namespace Model.Web
       copy.WebStyleSheetId = WebStyleSheetId
       copy.Name = Name
       copy.WebSiteThemeId = WebSiteThemeId
-      ' WebPartDesignId is set before this access, so the getter loads the stored areas first and
-      ' they are then cleared.
-      copy.WebPartAreaDesigns.Clear()
+      ' The areas are gathered in a local list and given to the copy at the end, so the copy's
+      ' getter does not load the stored areas.
+      Dim copyAreas As New GartaNiaObjectList(Of WebPartAreaDesign)
 
       For Each areaDesign As WebPartAreaDesign In WebPartAreaDesigns
         Dim designDesign As WebPartAreaDesign = WebPartAreaDesign.Create(Provider)
@@ -1047,13 +1047,21 @@ Namespace Model.Web
         Next
 
         ' If two source areas share a type, the later one replaces the earlier one in the copy.
-        If copy.GetIndexByType(designDesign.WebPartAreaType) < 0 Then
-          copy.WebPartAreaDesigns.Add(designDesign)
+        Dim index As Integer = -1
+        For n As Integer = 0 To copyAreas.Count - 1
+          If copyAreas(n).WebPartAreaType = designDesign.WebPartAreaType Then
+            index = n
+            Exit For
+          End If
+        Next
+        If index < 0 Then
+          copyAreas.Add(designDesign)
         Else
-          copy.WebPartAreaDesigns(copy.GetIndexByType(designDesign.WebPartAreaType)) = designDesign
+          copyAreas(index) = designDesign
         End If
       Next
 
+      copy._WebPartAreaDesigns = copyAreas
       Return copy
     End Function
 
