@@ -214,6 +214,7 @@ Namespace Model.Web
         .UserId = GetInteger(currentElement, "userId")
         .Account = GetString(currentElement, "account")
         .Domain = GetString(currentElement, "domain")
+        .Token = GetString(currentElement, "token")
         ' CType does not check the number, so a value with no matching member becomes an undefined
         ' enum value.
         .State = CType(GetInteger(currentElement, "state"), WebPasswordResetState)
