@@ -872,9 +872,8 @@ Namespace Model.Web
             ' The new file is named after Url and placed in the stylesheets folder with the
             ' extension ".css".
             Dim newCssFile As WebFile = WebFile.Create(Provider)
-            ' ASCII encoding turns every character above 127 in the generated CSS into "?". This
-            ' affects non-ASCII font names and non-ASCII text in custom CSS.
-            Dim cssData As Byte() = System.Text.Encoding.ASCII.GetBytes(GenerateCss(appRoot, relativePath, Me, published))
+            ' UTF-8 encoding keeps non-ASCII font names and non-ASCII text in custom CSS intact.
+            Dim cssData As Byte() = System.Text.Encoding.UTF8.GetBytes(GenerateCss(appRoot, relativePath, Me, published))
             newCssFile.Data = cssData
             newCssFile.Name = Me.Url
             newCssFile.DataSize = cssData.Length
@@ -1516,17 +1515,15 @@ Namespace Model.Web
 
         ''' <summary>
         ''' Returns String.Empty for Nothing or empty input. The result can still be empty, for
-        ''' example "123" gives "", which CheckAliasCharacters then rejects.
+        ''' example "!!!" gives "", which CheckAliasCharacters then rejects.
         ''' </summary>
         Public Shared Function RemoveIllegalAliasCharacters(ByVal aliasString As String) As String
             If String.IsNullOrEmpty(aliasString) Then Return String.Empty
             For Each c As Char In aliasString.ToCharArray()
-                ' Each character is tested alone against the whole alias pattern, which requires a
-                ' leading letter. So digits, hyphens and underscores are removed along with truly
-                ' illegal characters: "my-page_2" becomes "mypage". Replace removes every
-                ' occurrence of a rejected character at once, so repeated characters need no extra
-                ' pass.
-                If Not CheckAliasRegex.IsMatch(c) Then
+                ' Each character is tested alone against the set of allowed alias characters:
+                ' letters, digits, hyphens and underscores. Replace removes every occurrence of a
+                ' rejected character at once, so repeated characters need no extra pass.
+                If Not Regex.IsMatch(c, "^[a-zA-Z0-9\-_]$") Then
                     aliasString = aliasString.Replace(c, "")
                 End If
             Next
