@@ -249,6 +249,7 @@ Public Class WebSiteZoneTemplate
         importResult = String.Empty
 
         Dim zoneTemplate As WebSiteZoneTemplate
+        Dim zoneTemplateSaved As Boolean = False
         Try
             Dim document As New XmlDocument
             ' No external DTDs or entities are fetched while the uploaded file is loaded.
@@ -316,6 +317,7 @@ Public Class WebSiteZoneTemplate
             Next
             ' Only the last "WebSiteZoneTemplate" child is saved when the file holds several.
             zoneTemplate.Save()
+            zoneTemplateSaved = True
 
             ' The version message takes precedence: the partial-import message only appears when
             ' the version matches.
@@ -329,7 +331,7 @@ Public Class WebSiteZoneTemplate
 
             Return zoneTemplate
         Catch ex As Exception
-            If zoneTemplate IsNot Nothing Then zoneTemplate.Delete()
+            If zoneTemplateSaved AndAlso zoneTemplate IsNot Nothing Then zoneTemplate.Delete()
             Throw New Exception(ex.Message)
         End Try
     End Function
