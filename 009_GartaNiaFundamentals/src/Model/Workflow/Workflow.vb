@@ -562,7 +562,7 @@ Namespace Model.Workflow
       ' ", ". "{GROUP}" is replaced by the @General_Group label. The result is then split on ", "
       ' with empty parts dropped and rejoined. Example: "u1, u2, " and "{GROUP} g1, " give "u1,
       ' u2, <label> g1", with no trailing separator.
-      Dim permissionStr As String = UserNames & GroupNames.Replace("{GROUP}", Label.GetLabel("@General_Group"))
+      Dim permissionStr As String = UserNames & If(GroupNames, String.Empty).Replace("{GROUP}", Label.GetLabel("@General_Group"))
       Dim list As String() = permissionStr.Split(New String() {", "}, StringSplitOptions.RemoveEmptyEntries)
       Return String.Join(", ", list)
     End Function
