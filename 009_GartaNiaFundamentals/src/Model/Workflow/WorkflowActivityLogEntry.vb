@@ -367,7 +367,7 @@ Namespace Model.Workflow
       Get
         Dim retVal As String = Nothing
 
-        If retVal Is Nothing AndAlso WorkflowInstanceStarted_Local = Nothing Then
+        If retVal Is Nothing AndAlso WorkflowInstanceStarted = Nothing Then
           retVal = Nothing
         Else
           retVal = String.Format(Label.GetLabel("@Workflow_StartedByXOnY"), WorkflowInstanceStartedByName, WorkflowInstanceStarted_Local)
