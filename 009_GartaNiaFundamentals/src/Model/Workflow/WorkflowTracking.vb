@@ -105,7 +105,7 @@ Namespace Model.Workflow
 
         ' Read only when the attribute exists; otherwise the id stays 0.
         If Not (currentElement.Attributes("workflowInstanceInternalId") Is Nothing) Then
-          .WorkflowInstanceInternalId = GetInteger(currentElement, "workflowInstanceInternalId")
+          .WorkflowInstanceInternalId = CLng(Xml.XmlConvert.ToDouble(currentElement.Attributes("workflowInstanceInternalId").Value))
         End If
         .LastException = GartaNiaException.FromXml(currentElement, "lastException")
       End With
