@@ -22,7 +22,7 @@ Namespace Model.Designer
         Public Const DATE_FORMULA_VALIDATION_EXPRESSION As String = "(^-?\d+D$)|(^-?\d+M$)|(^-?\d+Y$)"
 
         Private _Pattern As String = String.Empty
-        Private _AllowedEmptyDate As Boolean
+        Private _AllowedEmptyDate As Boolean = True
         Private _DefaultValueType As MetaForms.DefaultDate = MetaForms.DefaultDate.NotSet
         Private _DefaultValue As Integer
         Private _MaximumDateString As String = String.Empty
@@ -449,7 +449,7 @@ Namespace Model.Designer
 
         Public Property AllowedEmptyDate As Boolean
             Get
-                Return True
+                Return _AllowedEmptyDate
             End Get
             Set(value As Boolean)
                 _AllowedEmptyDate = value

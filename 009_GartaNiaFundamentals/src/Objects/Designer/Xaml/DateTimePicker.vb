@@ -12,7 +12,7 @@ Namespace Objects.Designer.Xaml
 
     Inherits XamlControl
 
-    Private _AllowedEmptyDate As Boolean
+    Private _AllowedEmptyDate As Boolean = True
     Private _DefaultValueType As DefaultDate = DefaultDate.NotSet
     Private _DefaultValue As Integer
 
@@ -24,7 +24,7 @@ Namespace Objects.Designer.Xaml
 
     Public Property AllowedEmptyDate As Boolean
       Get
-        Return True
+        Return _AllowedEmptyDate
       End Get
       Set(ByVal value As Boolean)
         _AllowedEmptyDate = value
