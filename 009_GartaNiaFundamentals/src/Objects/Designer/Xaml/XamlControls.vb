@@ -146,8 +146,8 @@ Namespace Objects.Designer.Xaml
                 CType(Me, PartPicker).RelatedTo = GetAttributeValueString(currentElement, "relatedTo")
             End If
 
-            If TypeOf Me Is PartPicker AndAlso currentElement.HasAttribute(Model.Designer.XamlControl.PROPERTYNAME_COPY_DOCUMENT_PARTS_TO_PARENT_Attribute) Then
-                Dim setting = Model.Setting.Values.ExtractSettingForCopyDocumentPartsToParentFromString(Model.Designer.XamlControl.PROPERTYNAME_COPY_DOCUMENT_PARTS_TO_PARENT_Attribute)
+            If TypeOf Me Is Designer.Xaml.UserPicker AndAlso currentElement.HasAttribute(Model.Designer.XamlControl.PROPERTYNAME_COPY_DOCUMENT_PARTS_TO_PARENT_Attribute) Then
+                Dim setting = Model.Setting.Values.ExtractSettingForCopyDocumentPartsToParentFromString(GetAttributeValueString(currentElement, Model.Designer.XamlControl.PROPERTYNAME_COPY_DOCUMENT_PARTS_TO_PARENT_Attribute))
                 CType(Me, Designer.Xaml.UserPicker).CopyDocumentPartsToParent = setting
             End If
 
@@ -155,8 +155,9 @@ Namespace Objects.Designer.Xaml
                 If TypeOf Me Is XamlContainerControl Then
                     ' Handle Controls
                     For Each currentNode In currentElement.ChildNodes
-                        ' Every child node is converted to an element. A comment or text node
-                        ' among the children cannot be converted, so an exception is thrown.
+                        ' Only element nodes are loaded. A comment or text node among the
+                        ' children is skipped.
+                        If Not TypeOf currentNode Is XmlElement Then Continue For
                         Dim currentNodeElement As XmlElement = currentNode
                         Dim newXamlControl As XamlControl
                         ' The element name chooses the class. An element name that matches no
@@ -170,11 +171,12 @@ Namespace Objects.Designer.Xaml
                     Next
                 End If
                 ' TabControl derives from XamlControl, not XamlContainerControl, so at most one of
-                ' these two loops runs. Every child of a TabControl becomes a TabItem, whatever
-                ' its element name.
+                ' these two loops runs. Every child element of a TabControl becomes a TabItem,
+                ' whatever its name; comments and text are skipped.
                 If TypeOf Me Is TabControl Then
                     ' Handle Items
                     For Each currentNode In currentElement.ChildNodes
+                        If Not TypeOf currentNode Is XmlElement Then Continue For
                         Dim currentNodeElement As XmlElement = currentNode
                         Dim newTabItem As TabItem = New TabItem
                         CType(Me, TabControl).Items.Add(newTabItem)
@@ -267,9 +269,8 @@ Namespace Objects.Designer.Xaml
                 For Each currentTabItem In currentTabControl.Items
                     currentTabItem.ToXml(ownXml)
                 Next
-                ' The value comes from the HideNotes getter, not the stored field. A layout
-                ' without any note tab therefore always writes hideNotes as True, even after
-                ' HideNotes was set to False.
+                ' The value written here comes from the HideNotes getter. The TabControl ToXml
+                ' override then writes the stored field in its place.
                 SetAttributeValue(ownXml, "hideNotes", CType(Me, TabControl).HideNotes)
             End If
 
@@ -603,6 +604,12 @@ Namespace Objects.Designer.Xaml
                 Return "no matter"
             End Get
         End Property
+
+        Public Overrides Function ToXml(parentElement As XmlElement) As XmlElement
+            Dim ownXml As XmlElement = MyBase.ToXml(parentElement)
+            SetAttributeValue(ownXml, "hideNotes", _HideNotes)
+            Return ownXml
+        End Function
 
         Private _HideNotes As Boolean
         Public Property HideNotes As Boolean
