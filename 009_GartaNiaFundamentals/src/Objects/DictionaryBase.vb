@@ -74,7 +74,7 @@ Namespace Objects
     End Function
 
     Protected Function GetAttributeValueDate(currentElement As XmlElement, attributeName As String) As Date
-      Return DateTime.Parse(GetAttributeValue(currentElement, attributeName))
+      Return DateTime.Parse(GetAttributeValue(currentElement, attributeName), Nothing, System.Globalization.DateTimeStyles.RoundtripKind)
     End Function
 
     Protected Function GetAttributeValueBoolean(currentElement As XmlElement, attributeName As String) As Boolean
