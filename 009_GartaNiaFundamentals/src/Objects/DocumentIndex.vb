@@ -270,7 +270,7 @@ Namespace Objects
       Dim standardElement As XmlElement = xmlDocument.CreateElement("standard")
       propertiesElement.AppendChild(standardElement)
       ' Empty text or summary produces no element at all rather than an empty one.
-      If Text.Length > 0 Then
+      If Not String.IsNullOrEmpty(Text) Then
         Dim textElement As XmlElement = xmlDocument.CreateElement("text")
         textElement.InnerText = Text
         standardElement.AppendChild(textElement)
