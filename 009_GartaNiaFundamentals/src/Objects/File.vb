@@ -73,12 +73,12 @@ Public Class File
 
     ''' <summary>
     ''' Derived from Year and Sequence; the setter discards its value. Example: Year 2024 and
-    ''' Sequence 17 give "24-17". When Year.ToString has one character, Substring throws
-    ''' ArgumentOutOfRangeException; with exactly two characters the prefix is empty, as in "-17".
+    ''' Sequence 17 give "24-17". When Year.ToString has two characters or fewer, the prefix is
+    ''' empty, as in "-17".
     ''' </summary>
     Public Property FileNumber As String
         Get
-            Return Year.ToString.Substring(2) & "-" & Sequence.ToString
+            Return Year.ToString.Substring(Math.Min(2, Year.ToString.Length)) & "-" & Sequence.ToString
         End Get
         Set(value As String)
             ' Do nothing
@@ -119,7 +119,7 @@ Public Class File
         Me.Sequence = Me.GetAttributeValueInteger(currentElement, "sequence")
         Me.Title = Me.GetAttributeValue(currentElement, "title")
         Me.TypeId = Me.GetAttributeValueInteger(currentElement, "typeId")
-        Me.Sort = Me.GetAttributeValueInteger(currentElement, "sort")
+        Me.Sort = Me.GetAttributeValueDouble(currentElement, "sort")
         Me.Guid = Me.GetAttributeValue(currentElement, "guid")
         Me.Created = Me.GetAttributeValueDate(currentElement, "created")
         Me.CreatedBy = Me.GetAttributeValueInteger(currentElement, "createdBy")
