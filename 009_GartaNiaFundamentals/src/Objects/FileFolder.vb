@@ -60,7 +60,7 @@ Public Class FileFolder
         Me.FileId = Me.GetAttributeValueInteger(currentElement, "fileId")
         Me.OUId = Me.GetAttributeValueInteger(currentElement, "ouId")
         Me.Name = Me.GetAttributeValue(currentElement, "name")
-        Me.Sort = Me.GetAttributeValueInteger(currentElement, "sort")
+        Me.Sort = Me.GetAttributeValueDouble(currentElement, "sort")
         Me.Guid = Me.GetAttributeValue(currentElement, "guid")
         Me.Created = Me.GetAttributeValueDate(currentElement, "created")
         Me.CreatedBy = Me.GetAttributeValueInteger(currentElement, "createdBy")
