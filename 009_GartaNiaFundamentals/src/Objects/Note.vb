@@ -52,8 +52,8 @@ Namespace Objects
       ' ToXml writes through the Integer overload.
       _type = GetAttributeValue(currentElement, "type")
 
-      _created = GetAttributeValueDate(currentElement, "created")
-      _edited = GetAttributeValueDate(currentElement, "edited")
+      _created = GetAttributeValueDate(currentElement, "created").ToUniversalTime()
+      _edited = GetAttributeValueDate(currentElement, "edited").ToUniversalTime()
 
       _createdBy = GetAttributeValueInteger(currentElement, "createdby")
       _editedBy = GetAttributeValueInteger(currentElement, "editedby")
@@ -75,7 +75,7 @@ Namespace Objects
       SetAttributeValue(currentElement, "type", _type)
 
       ' Dates are written to the whole second in the "u" pattern, so milliseconds are lost. The Z
-      ' it appends is read back as UTC and turned into local time on load.
+      ' it appends is read back as UTC on load.
       SetAttributeValue(currentElement, "created", _created)
       SetAttributeValue(currentElement, "edited", _edited)
 
