@@ -49,8 +49,9 @@ Namespace Objects
       SetAttributeValue(ToXml, "allow", Math.Abs(CInt(Me.Allow)))
       SetAttributeValue(ToXml, "transactionuserid", Me.TransactionUserId)
       ' The "u" format does not convert the value to UTC. It writes the clock reading as it is,
-      ' with a trailing Z.
-      SetAttributeValue(ToXml, "created", Me.Created.ToString("u"))
+      ' with a trailing Z, so a Local value is converted to UTC first. Unspecified is taken as UTC,
+      ' as in Created_LocalTime.
+      SetAttributeValue(ToXml, "created", If(Me.Created.Kind = DateTimeKind.Local, Me.Created.ToUniversalTime(), Me.Created).ToString("u"))
       SetAttributeValue(ToXml, "createdby", Me.CreatedBy)
       SetAttributeValue(ToXml, "createdByDisplayName", Me.CreatedBy_DisplayName)
       SetAttributeValue(ToXml, "explicit", Math.Abs(CInt(Me.Explicit)))
