@@ -94,6 +94,7 @@ Public Class SearchResultJournalItem
 
     Public Sub New(ByVal currentElement As XmlElement)
         Me.New()
+        Item = New JournalItem() 'set object that will collect values from XML
         FromXml(currentElement)
     End Sub
 End Class
