@@ -60,7 +60,7 @@ Namespace Objects
 #Region " Methods & Functions "
 #Region " XML "
     ''' <summary>
-    ''' SecurityMode is not part of the XML. A loaded instance keeps its default of Auto.
+    ''' SecurityMode is stored as its integer value. XML without it keeps the default of Auto.
     ''' </summary>
     Public Overrides Sub FromXml(ByVal currentElement As System.Xml.XmlElement)
       MyBase.FromXml(currentElement)
@@ -72,6 +72,9 @@ Namespace Objects
       Me._SMTPPassword = Me.GetAttributeValueString(currentElement, "sMTPPassword")
       Me._Port = Me.GetAttributeValueString(currentElement, "port")
       Me._UseSsl = Me.GetAttributeValueBoolean(currentElement, "useSsl")
+      If currentElement.HasAttribute("securityMode") Then
+        Me._SecurityMode = CType(Me.GetAttributeValueInteger(currentElement, "securityMode"), SecureSocketOptions)
+      End If
       ' Enums are stored as their integer values, so the numeric values decide what loads back.
       Me._PotentialExceptionType = CType(Me.GetAttributeValueInteger(currentElement, "potentialExceptionType"), ExceptionType)
 
@@ -94,6 +97,7 @@ Namespace Objects
       Me.SetAttributeValue(currentElement, "sMTPPassword", Me._SMTPPassword)
       Me.SetAttributeValue(currentElement, "port", Me._Port)
       Me.SetAttributeValue(currentElement, "useSsl", Me._UseSsl)
+      Me.SetAttributeValue(currentElement, "securityMode", CType(Me._SecurityMode, Integer))
       Me.SetAttributeValue(currentElement, "potentialExceptionType", CType(Me._PotentialExceptionType, Integer))
 
       Me.SetAttributeValue(currentElement, "azureCloudInstance", CType(Me._OAuth2_AzureCloudInstance, Integer))
