@@ -111,7 +111,7 @@ Public Class SerializableObject
         Dim element As XmlElement = parentElement.OwnerDocument.CreateElement(name)
         parentElement.AppendChild(element)
 
-        ToXml(element)
+        ToXml_Basic(element)
 
         ' return the element
         Return element
