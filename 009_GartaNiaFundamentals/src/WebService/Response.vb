@@ -59,11 +59,7 @@ Public Class Response
             Dim number As Double
             If Not Double.TryParse(response, Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture, number) AndAlso Not response.ToLower().StartsWith("<object>") Then
                 Dim bytes As Byte() = System.Convert.FromBase64String(response)
-                Try
-                    response = CompressWrapper.ByteArrayToString(CompressWrapper.DeCompressBytes(bytes, 1))
-                Catch ex As Exception
-
-                End Try
+                response = CompressWrapper.ByteArrayToString(CompressWrapper.DeCompressBytes(bytes, 1))
             End If
         End If
 
