@@ -235,7 +235,7 @@ Namespace WebServiceClient
                     Return JsonConvert.DeserializeObject(Of T)(jsonResponse)
                 Catch innerEx As Exception
                     Throw New JsonSerializationException(
-                    $"Failed to deserialize JSON response: '{jsonResponse}'. Inner Exception: {ex.Message}", ex)
+                    $"Failed to deserialize JSON response: '{jsonResponse}'. Inner Exception: {innerEx.Message}", innerEx)
                 End Try
             End Try
 
@@ -366,6 +366,8 @@ Namespace WebServiceClient
                     Throw
                 Catch ex As JsonException
                     Throw New JsonException($"JSON deserialization error for {postString}: {ex.Message}", ex)
+                Catch ex As TaskCanceledException
+                    Throw New TimeoutException($"Request {postString} timed out or was canceled.", ex)
                 Catch ex As Exception
                     Throw New Exception($"An unexpected error occurred during call to {postString}: {ex.Message}", ex)
                 End Try
