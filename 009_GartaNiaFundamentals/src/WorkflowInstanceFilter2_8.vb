@@ -75,8 +75,8 @@ Public Class WorkflowInstanceFilter2_8
         ' GetElementsByTagName searches all descendants in document order, not only direct
         ' children, so the first match anywhere below parentElement is used.
         Dim xmlList As Xml.XmlNodeList = parentElement.GetElementsByTagName(nodeName)
-        If xmlList Is Nothing OrElse xmlList.Count <= 0 AndAlso xmlList.Item(0).Name <> nodeName Then
-            Throw New ArgumentException(String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", GetType(CustomTimePeriod).Name, xmlList.Item(0).Name))
+        If xmlList Is Nothing OrElse xmlList.Count <= 0 OrElse xmlList.Item(0).Name <> nodeName Then
+            Throw New ArgumentException(String.Format("The tag name of the current element in the XML is not correct. Expected: {0}. Was {1}.", GetType(CustomTimePeriod).Name, If(xmlList IsNot Nothing AndAlso xmlList.Count > 0, xmlList.Item(0).Name, String.Empty)))
         End If
         ' The named element is only a wrapper; the filter element itself must be its first child
         ' node.
