@@ -106,7 +106,7 @@ Public Class BaseSequenceActivity : Inherits System.Workflow.Activities.Sequence
         If gartaNiaField IsNot Nothing Then
             Return gartaNiaField.FieldValueInteger
         Else
-            Return New Integer?(0)
+            Return New Integer?()
         End If
     End Function
     Public Function GetFieldValueInteger(ByVal fieldName As String, Optional ByVal defaultValue As Integer = 0) As Integer
