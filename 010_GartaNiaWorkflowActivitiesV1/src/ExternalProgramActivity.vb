@@ -37,19 +37,23 @@ Public Class ExternalProgramActivity
             processreader.UserName = UserName
             processreader.Password = safeString
             processreader.Arguments = parameters
-            Dim processing As Process = System.Diagnostics.Process.Start(processreader)
-            processing.WaitForExit()
+            Using processing As Process = System.Diagnostics.Process.Start(processreader)
+                processing.BeginOutputReadLine()
+                processing.BeginErrorReadLine()
+                processing.WaitForExit()
+            End Using
         End Sub
 
         Private Sub TryExecutionSimple(ByVal executableName As String)
-            Dim processing As Process = System.Diagnostics.Process.Start(executableName)
-            processing.WaitForExit()
+            Using processing As Process = System.Diagnostics.Process.Start(executableName)
+                processing.WaitForExit()
+            End Using
 
         End Sub
 
 
         Public Sub ProcessExecute()
-            If String.IsNullOrEmpty(Me.FileName) Then
+            If String.IsNullOrEmpty(Me.FileName) AndAlso Me.ExternalExecutionList IsNot Nothing Then
                 Dim decryptedPassword As String = DecryptPassword(Me.Password)
                 Dim safestring As New System.Security.SecureString
                 For a = 0 To decryptedPassword.Length - 1
