@@ -314,7 +314,9 @@ Public Class PostPonedExecutionManager
 				End If
 			End If
 			If toContinue AndAlso nextInAQueue.IsProcessed Then
-				_PostPonedCallList.Remove(nextInAQueue)
+				SyncLock PostPonedCallListLocker
+					_PostPonedCallList.Remove(nextInAQueue)
+				End SyncLock
 				queueChanged = True
 			End If
 			If queueChanged Then
@@ -338,15 +340,17 @@ Public Class PostPonedExecutionManager
 	Public Shared Function GetPostPonedSendFormResult(ByVal workflowInstaneId As Guid, ByVal eventNumber As Nullable(Of Integer), ByRef executionResult As String) As Boolean
 		Dim continueWithEvent As Boolean = False
 		Dim foundSendForm As PostPonedSendForm = Nothing
-		For Each postPonedCall As IPostPonedCall In _PostPonedCallList
-			If TypeOf postPonedCall Is PostPonedSendForm Then
-				If DirectCast(postPonedCall, PostPonedSendForm).WorkflowInstanceId.Equals(workflowInstaneId) Then
-					If DirectCast(postPonedCall, PostPonedSendForm).EventNumber = eventNumber Then
-						foundSendForm = DirectCast(postPonedCall, PostPonedSendForm)
+		SyncLock PostPonedCallListLocker
+			For Each postPonedCall As IPostPonedCall In _PostPonedCallList
+				If TypeOf postPonedCall Is PostPonedSendForm Then
+					If DirectCast(postPonedCall, PostPonedSendForm).WorkflowInstanceId.Equals(workflowInstaneId) Then
+						If DirectCast(postPonedCall, PostPonedSendForm).EventNumber = eventNumber Then
+							foundSendForm = DirectCast(postPonedCall, PostPonedSendForm)
+						End If
 					End If
 				End If
-			End If
-		Next
+			Next
+		End SyncLock
 		If foundSendForm IsNot Nothing Then
 			If foundSendForm.IsProcessed Then
 				Exit Function
