@@ -69,6 +69,7 @@ Namespace WebService
 	Public Class [Shared]
 		Private Shared _Session As WebServiceSession
 		Private Shared _CustomWebService As GartaNiaCustomWebService.WebServiceSoapClient
+		Private Shared ReadOnly _CustomWebServiceLock As New Object()
 		''' <summary>
 		''' Set both endpoint fields before first use of CustomWebService; the client is built only
 		''' once.
@@ -121,20 +122,22 @@ Namespace WebService
 				If String.IsNullOrEmpty(CustomWebServerUrl) Then
 					Return Nothing
 				End If
-				If _CustomWebService Is Nothing Then
-					If CustomServiceEndpointAddress Is Nothing Then
-						_CustomWebService = New GartaNiaCustomWebService.WebServiceSoapClient("WebServiceSoap1")
-						' The five-second send timeout applies only to the configured endpoint; a
-						' supplied binding keeps its own timeouts.
-						_CustomWebService.Endpoint.Binding.SendTimeout = TimeSpan.FromSeconds(WebServiceTimeoutSeconds)
-					Else
-						_CustomWebService = New GartaNiaCustomWebService.WebServiceSoapClient(CustomServiceBinding, CustomServiceEndpointAddress)
+				SyncLock _CustomWebServiceLock
+					If _CustomWebService Is Nothing Then
+						If CustomServiceEndpointAddress Is Nothing Then
+							_CustomWebService = New GartaNiaCustomWebService.WebServiceSoapClient("WebServiceSoap1")
+							' The five-second send timeout applies only to the configured endpoint; a
+							' supplied binding keeps its own timeouts.
+							_CustomWebService.Endpoint.Binding.SendTimeout = TimeSpan.FromSeconds(WebServiceTimeoutSeconds)
+						Else
+							_CustomWebService = New GartaNiaCustomWebService.WebServiceSoapClient(CustomServiceBinding, CustomServiceEndpointAddress)
+						End If
+						_CustomWebService.ClientCredentials.Windows.AllowedImpersonationLevel = System.Security.Principal.TokenImpersonationLevel.Anonymous
+						' The address overrides any configured one, so the custom URL always wins.
+						_CustomWebService.Endpoint.Address = New EndpointAddress(CustomWebServerUrl & "?" & postfix)
 					End If
-					_CustomWebService.ClientCredentials.Windows.AllowedImpersonationLevel = System.Security.Principal.TokenImpersonationLevel.Anonymous
-					' The address overrides any configured one, so the custom URL always wins.
-					_CustomWebService.Endpoint.Address = New EndpointAddress(CustomWebServerUrl & "?" & postfix)
-				End If
-				Return _CustomWebService
+					Return _CustomWebService
+				End SyncLock
 			End Get
 			Set(ByVal value As GartaNiaCustomWebService.WebServiceSoapClient)
 				_CustomWebService = value
@@ -165,12 +168,13 @@ Namespace WebService
 			' ".../Service.asmx?StoreActivityLog".
 			ws.Url = GartaNiaWebServerUrl & "?" & postFix
 
-			_Session = WebServiceSession.Create()
+			Dim newSession = WebServiceSession.Create()
+			_Session = newSession
 
-			ws.Credentials = Session.NetworkCredentials
+			ws.Credentials = newSession.NetworkCredentials
 
 			ws.GartaNiaSoapHeaderValue = New GartaNiaSoapHeader()
-			ws.GartaNiaSoapHeaderValue.InstanceGUID = Session.Guid.ToString()
+			ws.GartaNiaSoapHeaderValue.InstanceGUID = newSession.Guid.ToString()
 
 			' Sixty seconds, in milliseconds.
 			ws.Timeout = 60000
