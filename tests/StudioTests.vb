@@ -437,6 +437,17 @@ Partial Public Class StudioTests
         Assert.Equal(Global.GartaNia.Fundamentals.Enums.Workflow.PublisherType.Initiator, savedData.AttachmentPublisher.PublisherType)
     End Sub
 
+    ''' <summary>Content pasted from Word keeps its manual line break (U+000B) and is read back from the saved version.</summary>
+    <Fact>
+    Public Sub ActivityDataWithALineBreakFromWordIsReadBack()
+        Dim workflow = Global.GartaNia.Fundamentals.Model.Workflow.Workflow.LoadById(_provider, 1, False)
+        Dim draft = Factory.CreateNewVersion(_provider, workflow)
+        SaveActivity(workflow, draft, "AddNote", New CreateAttachmentWithContentActivityData With {.AttachmentName = "Note", .AttachmentContent = "Agreed" & ChrW(11) & "Signed"})
+
+        Dim savedData = DirectCast(ActivityData.Deserialize(CStr(LoadActivity(1, "AddNote").Attribute("DataSerialized"))), CreateAttachmentWithContentActivityData)
+        Assert.Equal("Agreed" & ChrW(11) & "Signed", savedData.AttachmentContent)
+    End Sub
+
     ''' <summary>The only activity of the workflow: no other one has its name.</summary>
     Private Shared Function NoOtherActivityHasName(name As String, ByRef usedName As String) As Boolean
         Return False

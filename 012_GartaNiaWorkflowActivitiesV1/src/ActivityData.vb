@@ -292,7 +292,7 @@ Public Class ActivityData
         Using sr As New StringReader(serializedActivityData)
             ' This reader only peeks at the root element. A fresh reader is created below because
             ' this one has already advanced.
-            Using xr As XmlReader = XmlReader.Create(sr)
+            Using xr As XmlReader = XmlReader.Create(sr, New XmlReaderSettings() With {.CheckCharacters = False})
                 xr.MoveToContent()
                 Dim rootName As String = xr.LocalName
                 Dim rootType As Type = Nothing
@@ -302,7 +302,7 @@ Public Class ActivityData
                     Throw New SerializationException(String.Format("Unknown activity data type: {0}", rootName))
                 End If
 
-                Using reader As XmlReader = XmlReader.Create(New StringReader(serializedActivityData))
+                Using reader As XmlReader = XmlReader.Create(New StringReader(serializedActivityData), New XmlReaderSettings() With {.CheckCharacters = False})
                     Dim serializer As New DataContractSerializer(rootType, knownTypes)
                     Dim deserializedObject As Object = serializer.ReadObject(reader)
                     If Not TypeOf deserializedObject Is IActivityData Then
@@ -322,7 +322,7 @@ Public Class ActivityData
     ''' </summary>
     Public Shared Function Deserialize(Of TData As IActivityData)(serializedActivityData As String) As TData
         serializedActivityData = TransformLegacyXml(serializedActivityData)
-        Using reader As XmlReader = XmlReader.Create(New StringReader(serializedActivityData))
+        Using reader As XmlReader = XmlReader.Create(New StringReader(serializedActivityData), New XmlReaderSettings() With {.CheckCharacters = False})
             Dim serializer As New DataContractSerializer(GetType(TData))
             Dim deserializedObject As Object = serializer.ReadObject(reader)
             Return CType(deserializedObject, TData)
