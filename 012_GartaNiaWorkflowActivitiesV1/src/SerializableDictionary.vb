@@ -40,7 +40,9 @@ Public Class SerializableDictionary(Of TKey, TValue)
     ''' </summary>
     Public Sub ReadXml(ByVal reader As XmlReader) Implements IXmlSerializable.ReadXml
         Dim serializer As New DataContractSerializer(GetType(Dictionary(Of TKey, TValue)))
+        reader.ReadStartElement()
         Dim items As Dictionary(Of TKey, TValue) = DirectCast(serializer.ReadObject(reader), Dictionary(Of TKey, TValue))
+        reader.ReadEndElement()
 
         For Each item As KeyValuePair(Of TKey, TValue) In items
             MyBase.Add(item.Key, item.Value)
@@ -51,7 +53,7 @@ Public Class SerializableDictionary(Of TKey, TValue)
     ''' </summary>
     Public Sub WriteXml(ByVal writer As XmlWriter) Implements IXmlSerializable.WriteXml
         Dim serializer As New DataContractSerializer(GetType(Dictionary(Of TKey, TValue)))
-        serializer.WriteObject(writer, Me)
+        serializer.WriteObject(writer, New Dictionary(Of TKey, TValue)(Me))
     End Sub
 
 
