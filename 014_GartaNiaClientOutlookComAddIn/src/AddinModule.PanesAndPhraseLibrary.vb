@@ -111,9 +111,12 @@ Partial Public Class AddinModule
                             ' language ID, not a fixed en-US.
                             Dim englishUsCulture As New CultureInfo(Me.ExcelApp.LanguageSettings.LanguageID(Office.MsoAppLanguageID.msoLanguageIDUI))
                             Threading.Thread.CurrentThread.CurrentCulture = englishUsCulture
-                            _sourcePath = UserInterface.OneDrive.CheckOutPathConverter.NormalizeOfficeDocumentPath(CType(Me.ExcelApp.ActiveWorkbook, Excel.Workbook).Path, CType(Me.ExcelApp.ActiveWorkbook, Excel.Workbook).Name)
-                            isReadOnly = CType(Me.ExcelApp.ActiveWorkbook, Excel.Workbook).ReadOnly
-                            Threading.Thread.CurrentThread.CurrentCulture = cultureBefore
+                            Try
+                                _sourcePath = UserInterface.OneDrive.CheckOutPathConverter.NormalizeOfficeDocumentPath(CType(Me.ExcelApp.ActiveWorkbook, Excel.Workbook).Path, CType(Me.ExcelApp.ActiveWorkbook, Excel.Workbook).Name)
+                                isReadOnly = CType(Me.ExcelApp.ActiveWorkbook, Excel.Workbook).ReadOnly
+                            Finally
+                                Threading.Thread.CurrentThread.CurrentCulture = cultureBefore
+                            End Try
                             success = True
                         Else
                             ' The wait grows with trial: 0 ms on the first attempt, then 500 and
@@ -339,9 +342,12 @@ Partial Public Class AddinModule
                 Dim provider As GartaNia.Fundamentals.Model.Providers.WebService.Provider = Engine.Provider.Clone()
                 ' An exception from this load reaches the caller. The flag stays set and the
                 ' previous cache is kept, so the next read tries again.
-                _CheckedOutDocuments = GartaNia.Fundamentals.Model.UsageLists.MostRecentlyUsedBaseItem.LoadCheckedOutDocuments(provider, True, True, -1)
-                If provider IsNot Nothing Then provider.Dispose()
-                provider = Nothing
+                Try
+                    _CheckedOutDocuments = GartaNia.Fundamentals.Model.UsageLists.MostRecentlyUsedBaseItem.LoadCheckedOutDocuments(provider, True, True, -1)
+                Finally
+                    If provider IsNot Nothing Then provider.Dispose()
+                    provider = Nothing
+                End Try
                 NeedRefreshMruCashe = False
             End If
             Return _CheckedOutDocuments
