@@ -208,10 +208,13 @@ Partial Public Class AddinModule
 					' The version lookup runs on a clone of Engine.Provider, and the clone is
 					' disposed right after the one call.
 					Dim _provider As GartaNia.Fundamentals.Model.Providers.WebService.Provider = DirectCast(Engine.Provider.Clone(), GartaNia.Fundamentals.Model.Providers.WebService.Provider)
-					docVersion.Version = _provider.DocumentVersion.LoadLatest(documentId).Version
-					If _provider IsNot Nothing Then
-						_provider.Dispose()
-					End If
+					Try
+						docVersion.Version = _provider.DocumentVersion.LoadLatest(documentId).Version
+					Finally
+						If _provider IsNot Nothing Then
+							_provider.Dispose()
+						End If
+					End Try
 
 					_provider = Nothing
 
@@ -219,10 +222,14 @@ Partial Public Class AddinModule
 				End If
 			Else
 				Dim _provider As GartaNia.Fundamentals.Model.Providers.WebService.Provider = DirectCast(Engine.Provider.Clone(), GartaNia.Fundamentals.Model.Providers.WebService.Provider)
-				Dim latestVersion As String = _provider.DocumentVersion.LoadLatest(documentId).Version
-				If _provider IsNot Nothing Then
-					_provider.Dispose()
-				End If
+				Dim latestVersion As String
+				Try
+					latestVersion = _provider.DocumentVersion.LoadLatest(documentId).Version
+				Finally
+					If _provider IsNot Nothing Then
+						_provider.Dispose()
+					End If
+				End Try
 
 				_provider = Nothing
 
@@ -233,15 +240,15 @@ Partial Public Class AddinModule
 
 	''' <summary>
 	''' Removes the first entry whose path matches, then stops. Stopping right after Remove
-	''' keeps the index loop from running over a changed dictionary. The comparison is exact and
-	''' case-sensitive.
+	''' keeps the index loop from running over a changed dictionary. The given path is lowercased
+	''' to match the stored form before the comparison.
 	''' </summary>
 	Private Sub RemoveVersionByPath(path As String)
 		If Not String.IsNullOrEmpty(path) Then
 			For i As Integer = 0 To InteropInstance.GartaniaReadModeDocuments.Count - 1
 				Dim itm As KeyValuePair(Of Integer, DocumentVersionByPath) = InteropInstance.GartaniaReadModeDocuments.ElementAt(i)
 
-				If itm.Value.Path = path Then
+				If itm.Value.Path = path.ToLower() Then
 					InteropInstance.GartaniaReadModeDocuments.Remove(itm.Key)
 					Return
 				End If
@@ -365,8 +372,10 @@ Partial Public Class AddinModule
 			End If
 		Finally
 			' Finally also runs on the early Return above, so Logout is called on every Word
-			' close.
-			InteropInstance.Logout()
+			' close while an instance exists.
+			If InteropInstance IsNot Nothing Then
+				InteropInstance.Logout()
+			End If
 		End Try
 	End Sub
 
@@ -406,14 +415,17 @@ Partial Public Class AddinModule
 
 	Private Sub adxExcelEvents_WindowActivate(sender As Object, hostObj As Object) Handles adxExcelEvents.WorkbookActivate
 		' The thread culture follows Excel's UI language while the refresh message is sent,
-		' and is restored afterwards. The early return leaves Excel's culture in place.
+		' and is restored afterwards, also on the early return.
 		Dim excelCulture As New System.Globalization.CultureInfo(ExcelApp.LanguageSettings.LanguageID(Office.MsoAppLanguageID.msoLanguageIDUI))
 		Dim cultureOfThread As System.Globalization.CultureInfo = System.Threading.Thread.CurrentThread.CurrentCulture
 
 		System.Threading.Thread.CurrentThread.CurrentCulture = excelCulture
-		If Engine.Provider Is Nothing Then Return
-		SendMessage(REFRESH_RIBBON_MESSAGE)
-		System.Threading.Thread.CurrentThread.CurrentCulture = cultureOfThread
+		Try
+			If Engine.Provider Is Nothing Then Return
+			SendMessage(REFRESH_RIBBON_MESSAGE)
+		Finally
+			System.Threading.Thread.CurrentThread.CurrentCulture = cultureOfThread
+		End Try
 	End Sub
 
 #Region "FinishEditingAdxRibbonMenu Events"
