@@ -268,18 +268,19 @@ Partial Public Class AddinModule
 
                 ' Without a checked-out file nothing is shown and the click ends silently.
                 If documentCheckedOutExists Then
-                    Dim pdfUaForm = New GartaNia.Client.PdfUa.PdfUaTestForm(loadedDocument)
-                    ' The test form can request a draft check-in. That check-in keeps the
-                    ' document open.
-                    AddHandler pdfUaForm.NeedToSaveDraft, AddressOf OnNeedSaveDraft
+                    Using pdfUaForm = New GartaNia.Client.PdfUa.PdfUaTestForm(loadedDocument)
+                        ' The test form can request a draft check-in. That check-in keeps the
+                        ' document open.
+                        AddHandler pdfUaForm.NeedToSaveDraft, AddressOf OnNeedSaveDraft
 
-                    Dim customDocumentPath As String = InteropInstance.GetPathForDocument("http://itsahack", WordApp.ActiveDocument.Name, WordApp.ActiveDocument, WordApp, False, loadedDocument.Id)
-                    pdfUaForm.OverrideDocumentPath = customDocumentPath
+                        Dim customDocumentPath As String = InteropInstance.GetPathForDocument("http://itsahack", WordApp.ActiveDocument.Name, WordApp.ActiveDocument, WordApp, False, loadedDocument.Id)
+                        pdfUaForm.OverrideDocumentPath = customDocumentPath
 
-                    pdfUaForm.ShowDialog()
-                    ' The temporary copy is deleted only after the dialog closes normally.
-                    ' Exceptions in this handler are logged and never shown to the user.
-                    InteropInstance.TryDeleteFile(customDocumentPath)
+                        pdfUaForm.ShowDialog()
+                        ' The temporary copy is deleted only after the dialog closes normally.
+                        ' Exceptions in this handler are logged and never shown to the user.
+                        InteropInstance.TryDeleteFile(customDocumentPath)
+                    End Using
                 End If
 
             End If
