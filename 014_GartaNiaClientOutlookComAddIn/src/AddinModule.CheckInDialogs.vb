@@ -252,16 +252,17 @@ Partial Public Class AddinModule
                         act.Job = 10012325
                     Case 6
                         act.Job = 10012323
-
+                    Case Else
+                        act.Job = 10012303
                 End Select
-
-                act.Job = 10012303
 
                 act.Document = doc
                 act.Execute()
             End If
         Catch ex As Exception
-
+            If Engine.Provider IsNot Nothing Then
+                GartaNia.Fundamentals.Model.Log.LogException.LogFromOutlook(Engine.Provider, ex.ToString(), True)
+            End If
         End Try
     End Sub
 
