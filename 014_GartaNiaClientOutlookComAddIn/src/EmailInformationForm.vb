@@ -65,8 +65,9 @@ Public Class EmailInformationForm
             ' next access. Without a provider this returns Nothing without logging.
             If _EmailDestinationLog Is Nothing AndAlso Engine.Provider IsNot Nothing Then
                 Me.AddinModule.StartOperationLog()
+                Dim DataProvider As GartaNia.Fundamentals.Model.Provider = Nothing
                 Try
-                    Dim DataProvider As GartaNia.Fundamentals.Model.Provider = Engine.Provider.Clone()
+                    DataProvider = Engine.Provider.Clone()
                     ' Keys are tried in list order, and the first key with a log wins.
                     For Each Key As String In EmailKey
                         _EmailDestinationLog = DestinationLog.LoadByEmailKey(DataProvider, Key)
@@ -74,10 +75,6 @@ Public Class EmailInformationForm
                             Exit For
                         End If
                     Next
-                    If DataProvider IsNot Nothing Then
-                        DataProvider.Dispose()
-                    End If
-                    DataProvider = Nothing
                 Catch ex As Exception
                     ' Kept for the caller through the Exception property. The dialog itself just
                     ' shows the not-archived panel.
@@ -85,6 +82,11 @@ Public Class EmailInformationForm
                     _EmailDestinationLog = Nothing
 
                     Me.AddinModule.WriteOperationLog("Loading email destination log failed with exception: " & ex.ToString)
+                Finally
+                    If DataProvider IsNot Nothing Then
+                        DataProvider.Dispose()
+                    End If
+                    DataProvider = Nothing
                 End Try
                 Me.AddinModule.WriteOperationLog("Loading email destination log")
             End If
@@ -334,7 +336,9 @@ Public Class EmailInformationForm
     End Function
 
     Private Sub CopyToClipboardButtonX_Click(sender As Object, e As EventArgs) Handles CaseNumberInfoTextBoxX.ButtonCustomClick
-        My.Computer.Clipboard.SetText(CaseNumberInfoTextBoxX.Text)
+        If Not String.IsNullOrEmpty(CaseNumberInfoTextBoxX.Text) Then
+            My.Computer.Clipboard.SetText(CaseNumberInfoTextBoxX.Text)
+        End If
     End Sub
 
 #End Region
