@@ -194,7 +194,7 @@ Partial Public Class SigningPanelControl
             Dim docPropertiesXL As Object
             Dim justObjXL As Object = Nothing
             Dim docPropertyCountXL As Integer
-            Dim currentCulture As CultureInfo
+            Dim currentCulture As CultureInfo = Thread.CurrentThread.CurrentCulture
             Try
                 wbXL = AddinModule.ExcelApp.ActiveWorkbook
 
@@ -243,8 +243,10 @@ Partial Public Class SigningPanelControl
                 currentCulture = Thread.CurrentThread.CurrentCulture
                 Thread.CurrentThread.CurrentCulture = New CultureInfo("en-US")
 
-                wbXL.Save()
-                wbXL.Saved = False 'trigger save
+                If wbXL IsNot Nothing Then
+                    wbXL.Save()
+                    wbXL.Saved = False 'trigger save
+                End If
 
             Finally
                 Thread.CurrentThread.CurrentCulture = currentCulture
@@ -403,7 +405,11 @@ Partial Public Class SigningPanelControl
                         Try
                             ' Only in the generic branch is a picture that was already added
                             ' removed. nextImageShape may still be Nothing, hence the guarded Try.
-                            nextImageShape.Delete()
+                            If topImageShape IsNot Nothing Then
+                                topImageShape.Delete()
+                            Else
+                                nextImageShape.Delete()
+                            End If
                         Catch
                         End Try
                         Try

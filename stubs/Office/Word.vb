@@ -668,6 +668,10 @@ Namespace Microsoft.Office.Interop.Word
         Public Sub ZOrder(ByVal ZOrderCmd As MsoZOrderCmd)
             ZOrderPosition = ZOrderCmd
         End Sub
+
+        ''' <summary>The document here keeps no floating pictures (ConvertToShape), so none is left to remove.</summary>
+        Public Sub Delete()
+        End Sub
     End Class
 
 End Namespace
