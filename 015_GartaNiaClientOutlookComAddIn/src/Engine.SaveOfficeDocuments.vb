@@ -60,194 +60,202 @@ Partial Public Class Engine
         newCultureInfo = New CultureInfo(newCultureLCID)
         System.Threading.Thread.CurrentThread.CurrentCulture = newCultureInfo
         Track("SaveExcelDocument. After culture change")
+        Try
 
 
-        Dim targetPath As String
-        Dim effectivePathToDocument As String = ""
-        If excelApp.ActiveWorkbook Is Nothing Then
-            MsgBox_OldStyle(Label.GetLabel("@SKI_OpenWorkbookBeforeSave"), MsgBoxStyle.OkOnly, Nothing)
-            Return ""
-        End If
-        Dim homeDirectory As String = Provider.CurrentUser.HomeDirectoryReadOnly
-
-        Track("SaveExcelDocument. String.IsNullOrEmpty(ExcelApp.ActiveWorkbook.Path) OrElse ExcelApp.ActiveWorkbook.ReadOnly")
-        If String.IsNullOrEmpty(excelApp.ActiveWorkbook.Path) OrElse excelApp.ActiveWorkbook.ReadOnly = True Then
-            'Code to manage new/check-in documents 
-
-            Dim tempDirectory As String
-
-            tempDirectory = homeDirectory
-
-            Track("SaveExcelDocument. IsNullOrEmpty(ExcelApp.ActiveWorkbook.Path): " & String.IsNullOrEmpty(excelApp.ActiveWorkbook.Path).ToString())
-            Track("ExcelApp.ActiveWorkbook.ReadOnly: " & excelApp.ActiveWorkbook.ReadOnly.ToString())
-
-            ' Read-only state, path and name are captured before SaveAs, because after SaveAs
-            ' the open workbook points at the copy in the home folder and is no longer
-            ' read-only.
-            Dim isReadOnly As Boolean = excelApp.ActiveWorkbook.ReadOnly
-            Dim sourcePath As String = excelApp.ActiveWorkbook.Path
-            Track("SourcePath: " & sourcePath)
-            Dim sourceFileName As String = excelApp.ActiveWorkbook.Name
-            Track("SourceFileName: " & sourceFileName)
-            Dim temporaryTargetPath As String = Path.Combine(tempDirectory, excelApp.ActiveWorkbook.Name)
-            Track("Document will be temporary saved to: " & temporaryTargetPath)
-
-            Try
-                ' SaveAs keeps the workbook's current FileFormat and access mode, so the copy
-                ' has the same format as the original.
-                excelApp.ActiveWorkbook.SaveAs(temporaryTargetPath, excelApp.ActiveWorkbook.FileFormat,
-                                               Type.Missing, Type.Missing, Type.Missing, Type.Missing,
-                                               Excel.XlSaveAsAccessMode.xlNoChange, Type.Missing,
-                                               Type.Missing, Type.Missing, Type.Missing)
-
-            Catch ex As Exception
-                MsgBox_OldStyle(label.GetLabel("@General_DocumentCannotBeSaved"), MsgBoxStyle.OkOnly, Nothing)
-                GartaNia.Fundamentals.Model.Log.LogException.LogFromOutlook(Provider, ex.ToString(), True)
+            Dim targetPath As String
+            Dim effectivePathToDocument As String = ""
+            If excelApp.ActiveWorkbook Is Nothing Then
+                MsgBox_OldStyle(Label.GetLabel("@SKI_OpenWorkbookBeforeSave"), MsgBoxStyle.OkOnly, Nothing)
                 Return ""
-            End Try
-            Track("Saved")
-
-            ' Only a read-only workbook is looked up among the checked-out documents. A new
-            ' workbook stays in the home folder.
-            If isReadOnly Then
-                Dim i As GartaNia.Fundamentals.Model.Providers.WebService.Provider
-                ' The lookup runs on a clone of Provider, which is disposed right after the
-                ' call. The shared Provider is not disposed.
-                i = Provider.Clone
-
-                Dim result As GartaNiaObjectList(Of UsageLists.MostRecentlyUsedBaseItem)
-
-                result = UsageLists.MostRecentlyUsedBaseItem.LoadCheckedOutDocuments(i, True, True, -1)
-
-                i?.Dispose()
-                i = Nothing
-
-                Track("Searching matching document in CheckedOut list")
-                If result IsNot Nothing Then
-                    ' Each item is cast to MostRecentlyUsedDocument, so an item of any other
-                    ' type throws InvalidCastException here.
-                    For Each mru As Fundamentals.Model.UsageLists.MostRecentlyUsedDocument In result
-                        Dim checkOutFileName As String = Path.GetFileName(mru.CheckOutPath)
-                        Track("Doc.CheckOutPath: " & mru.CheckOutPath)
-                        Track("DocFileName: " & checkOutFileName)
-                        Track("SourceFileName: " & sourceFileName)
-                        Track("****************************")
-                        ' Matching is by file name only and ignores case, and the first match
-                        ' wins. For example, "Budget.XLSX" matches "...\Checkout\budget.xlsx"
-                        ' whatever folder the checkout file is in.
-                        If checkOutFileName.ToLower.Equals(sourceFileName.ToLower) Then
-                            Track("Match found: " & mru.CheckOutPath)
-                            ' The home-folder copy overwrites the checked-out file, and that
-                            ' file's folder becomes the folder handed to GetPathForDocument.
-                            System.IO.File.Copy(temporaryTargetPath, mru.CheckOutPath, True)
-
-                            effectivePathToDocument = Path.GetDirectoryName(mru.CheckOutPath)
-                            Track("EffectivePathToDocument: " & effectivePathToDocument)
-
-                            Exit For
-                        End If
-                    Next
-                End If
-
-                ' When no checked-out file matches, or the list is Nothing, the home folder is
-                ' returned as the document folder.
-                If String.IsNullOrEmpty(effectivePathToDocument) Then
-                    effectivePathToDocument = tempDirectory
-                End If
-
-            Else
-                ' For a new workbook that is not read-only, Path is now the home folder,
-                ' because SaveAs has already moved the workbook there.
-                effectivePathToDocument = excelApp.ActiveWorkbook.Path
             End If
-        Else
-            Dim tempDirectory As String
+            Dim homeDirectory As String = Provider.CurrentUser.HomeDirectoryReadOnly
 
-            tempDirectory = homeDirectory
+            Track("SaveExcelDocument. String.IsNullOrEmpty(ExcelApp.ActiveWorkbook.Path) OrElse ExcelApp.ActiveWorkbook.ReadOnly")
+            If String.IsNullOrEmpty(excelApp.ActiveWorkbook.Path) OrElse excelApp.ActiveWorkbook.ReadOnly = True Then
+                'Code to manage new/check-in documents 
 
-            Dim sourcePath As String = excelApp.ActiveWorkbook.Path
-            Track("SourcePath: " & sourcePath)
-            Dim sourceFileName As String = excelApp.ActiveWorkbook.Name
-            Track("SourceFileName: " & sourceFileName)
+                Dim tempDirectory As String
 
-            Dim temporaryTargetPath As String = Path.Combine(tempDirectory, excelApp.ActiveWorkbook.Name)
+                tempDirectory = homeDirectory
 
-            Track("Document will be temporary saved to: " & temporaryTargetPath)
+                Track("SaveExcelDocument. IsNullOrEmpty(ExcelApp.ActiveWorkbook.Path): " & String.IsNullOrEmpty(excelApp.ActiveWorkbook.Path).ToString())
+                Track("ExcelApp.ActiveWorkbook.ReadOnly: " & excelApp.ActiveWorkbook.ReadOnly.ToString())
 
-            Try
-                ' This is an in-place save. If Excel still refuses, the workbook is saved into
-                ' the home folder and the checkout list is always searched, whatever Excel
-                ' reported for ReadOnly.
-                excelApp.ActiveWorkbook.Save()
-                effectivePathToDocument = excelApp.ActiveWorkbook.Path
-            Catch ex As Exception
-
-                Track("Ups! The document is probably readonly, but Excel thinks it is not!")
-                GartaNia.Fundamentals.Model.Log.LogException.LogFromOutlook(Provider, ex.ToString(), True)
+                ' Read-only state, path and name are captured before SaveAs, because after SaveAs
+                ' the open workbook points at the copy in the home folder and is no longer
+                ' read-only.
+                Dim isReadOnly As Boolean = excelApp.ActiveWorkbook.ReadOnly
+                Dim sourcePath As String = excelApp.ActiveWorkbook.Path
+                Track("SourcePath: " & sourcePath)
+                Dim sourceFileName As String = excelApp.ActiveWorkbook.Name
+                Track("SourceFileName: " & sourceFileName)
+                Dim temporaryTargetPath As String = Path.Combine(tempDirectory, excelApp.ActiveWorkbook.Name)
+                Track("Document will be temporary saved to: " & temporaryTargetPath)
 
                 Try
+                    ' SaveAs keeps the workbook's current FileFormat and access mode, so the copy
+                    ' has the same format as the original.
                     excelApp.ActiveWorkbook.SaveAs(temporaryTargetPath, excelApp.ActiveWorkbook.FileFormat,
                                                    Type.Missing, Type.Missing, Type.Missing, Type.Missing,
                                                    Excel.XlSaveAsAccessMode.xlNoChange, Type.Missing,
                                                    Type.Missing, Type.Missing, Type.Missing)
 
-                Catch ex2 As Exception
-                    MsgBox_OldStyle(Label.GetLabel("@General_DocumentCannotBeSaved"), MsgBoxStyle.OkOnly, Nothing)
-                    GartaNia.Fundamentals.Model.Log.LogException.LogFromOutlook(Provider, ex2.ToString(), True)
+                Catch ex As Exception
+                    MsgBox_OldStyle(label.GetLabel("@General_DocumentCannotBeSaved"), MsgBoxStyle.OkOnly, Nothing)
+                    GartaNia.Fundamentals.Model.Log.LogException.LogFromOutlook(Provider, ex.ToString(), True)
                     Return ""
                 End Try
-
                 Track("Saved")
 
+                ' Only a read-only workbook is looked up among the checked-out documents. A new
+                ' workbook stays in the home folder.
+                If isReadOnly Then
+                    Dim i As GartaNia.Fundamentals.Model.Providers.WebService.Provider
+                    ' The lookup runs on a clone of Provider, which is disposed right after the
+                    ' call. The shared Provider is not disposed.
+                    i = Provider.Clone
 
-                Dim result As GartaNiaObjectList(Of UsageLists.MostRecentlyUsedBaseItem)
-                Dim i As GartaNia.Fundamentals.Model.Providers.WebService.Provider
-                i = Provider.Clone
+                    Dim result As GartaNiaObjectList(Of UsageLists.MostRecentlyUsedBaseItem)
 
-                result = UsageLists.MostRecentlyUsedBaseItem.LoadCheckedOutDocuments(i, True, True, -1)
+                    Try
+                        result = UsageLists.MostRecentlyUsedBaseItem.LoadCheckedOutDocuments(i, True, True, -1)
+                    Finally
+                        i?.Dispose()
+                        i = Nothing
+                    End Try
 
-                i?.Dispose()
-                i = Nothing
+                    Track("Searching matching document in CheckedOut list")
+                    If result IsNot Nothing Then
+                        ' Each item is cast to MostRecentlyUsedDocument, so an item of any other
+                        ' type throws InvalidCastException here.
+                        For Each mru As Fundamentals.Model.UsageLists.MostRecentlyUsedDocument In result
+                            Dim checkOutFileName As String = Path.GetFileName(mru.CheckOutPath)
+                            Track("Doc.CheckOutPath: " & mru.CheckOutPath)
+                            Track("DocFileName: " & checkOutFileName)
+                            Track("SourceFileName: " & sourceFileName)
+                            Track("****************************")
+                            ' Matching is by file name only and ignores case, and the first match
+                            ' wins. For example, "Budget.XLSX" matches "...\Checkout\budget.xlsx"
+                            ' whatever folder the checkout file is in.
+                            If checkOutFileName.ToLower.Equals(sourceFileName.ToLower) Then
+                                Track("Match found: " & mru.CheckOutPath)
+                                ' The home-folder copy overwrites the checked-out file, and that
+                                ' file's folder becomes the folder handed to GetPathForDocument.
+                                System.IO.File.Copy(temporaryTargetPath, mru.CheckOutPath, True)
 
-                Track("Searching matching document in CheckedOut list")
+                                effectivePathToDocument = Path.GetDirectoryName(mru.CheckOutPath)
+                                Track("EffectivePathToDocument: " & effectivePathToDocument)
 
-                If result IsNot Nothing Then
+                                Exit For
+                            End If
+                        Next
+                    End If
 
-                    For Each mru As Fundamentals.Model.UsageLists.MostRecentlyUsedDocument In result
-                        Dim checkOutFileName As String = Path.GetFileName(mru.CheckOutPath)
-                        Track("Doc.CheckOutPath: " & mru.CheckOutPath)
-                        Track("DocFileName: " & checkOutFileName)
-                        Track("SourceFileName: " & sourceFileName)
-                        Track("****************************")
-                        If checkOutFileName.ToLower.Equals(sourceFileName.ToLower) Then
-                            Track("Match found: " & mru.CheckOutPath)
-                            System.IO.File.Copy(temporaryTargetPath, mru.CheckOutPath, True)
+                    ' When no checked-out file matches, or the list is Nothing, the home folder is
+                    ' returned as the document folder.
+                    If String.IsNullOrEmpty(effectivePathToDocument) Then
+                        effectivePathToDocument = tempDirectory
+                    End If
 
-                            effectivePathToDocument = Path.GetDirectoryName(mru.CheckOutPath)
-                            Track("EffectivePathToDocument: " & effectivePathToDocument)
-
-                            Exit For
-                        End If
-                    Next
-
+                Else
+                    ' For a new workbook that is not read-only, Path is now the home folder,
+                    ' because SaveAs has already moved the workbook there.
+                    effectivePathToDocument = excelApp.ActiveWorkbook.Path
                 End If
+            Else
+                Dim tempDirectory As String
 
-                If String.IsNullOrEmpty(effectivePathToDocument) Then
-                    effectivePathToDocument = tempDirectory
-                End If
+                tempDirectory = homeDirectory
 
-            End Try
+                Dim sourcePath As String = excelApp.ActiveWorkbook.Path
+                Track("SourcePath: " & sourcePath)
+                Dim sourceFileName As String = excelApp.ActiveWorkbook.Name
+                Track("SourceFileName: " & sourceFileName)
 
-        End If
+                Dim temporaryTargetPath As String = Path.Combine(tempDirectory, excelApp.ActiveWorkbook.Name)
 
-        ' ActiveWorkbook is read after any SaveAs, so Name and the workbook object passed here
-        ' belong to the saved copy.
-        targetPath = GetPathForDocument(effectivePathToDocument, excelApp.ActiveWorkbook.Name, excelApp.ActiveWorkbook,
-                                        Nothing, False, documentId)
-        Thread.CurrentThread.CurrentCulture = oldCultureInfo
+                Track("Document will be temporary saved to: " & temporaryTargetPath)
 
-        Track("Result path: " & targetPath)
-        Return targetPath
+                Try
+                    ' This is an in-place save. If Excel still refuses, the workbook is saved into
+                    ' the home folder and the checkout list is always searched, whatever Excel
+                    ' reported for ReadOnly.
+                    excelApp.ActiveWorkbook.Save()
+                    effectivePathToDocument = excelApp.ActiveWorkbook.Path
+                Catch ex As Exception
+
+                    Track("Ups! The document is probably readonly, but Excel thinks it is not!")
+                    GartaNia.Fundamentals.Model.Log.LogException.LogFromOutlook(Provider, ex.ToString(), True)
+
+                    Try
+                        excelApp.ActiveWorkbook.SaveAs(temporaryTargetPath, excelApp.ActiveWorkbook.FileFormat,
+                                                       Type.Missing, Type.Missing, Type.Missing, Type.Missing,
+                                                       Excel.XlSaveAsAccessMode.xlNoChange, Type.Missing,
+                                                       Type.Missing, Type.Missing, Type.Missing)
+
+                    Catch ex2 As Exception
+                        MsgBox_OldStyle(Label.GetLabel("@General_DocumentCannotBeSaved"), MsgBoxStyle.OkOnly, Nothing)
+                        GartaNia.Fundamentals.Model.Log.LogException.LogFromOutlook(Provider, ex2.ToString(), True)
+                        Return ""
+                    End Try
+
+                    Track("Saved")
+
+
+                    Dim result As GartaNiaObjectList(Of UsageLists.MostRecentlyUsedBaseItem)
+                    Dim i As GartaNia.Fundamentals.Model.Providers.WebService.Provider
+                    i = Provider.Clone
+
+                    Try
+                        result = UsageLists.MostRecentlyUsedBaseItem.LoadCheckedOutDocuments(i, True, True, -1)
+                    Finally
+                        i?.Dispose()
+                        i = Nothing
+                    End Try
+
+                    Track("Searching matching document in CheckedOut list")
+
+                    If result IsNot Nothing Then
+
+                        For Each mru As Fundamentals.Model.UsageLists.MostRecentlyUsedDocument In result
+                            Dim checkOutFileName As String = Path.GetFileName(mru.CheckOutPath)
+                            Track("Doc.CheckOutPath: " & mru.CheckOutPath)
+                            Track("DocFileName: " & checkOutFileName)
+                            Track("SourceFileName: " & sourceFileName)
+                            Track("****************************")
+                            If checkOutFileName.ToLower.Equals(sourceFileName.ToLower) Then
+                                Track("Match found: " & mru.CheckOutPath)
+                                System.IO.File.Copy(temporaryTargetPath, mru.CheckOutPath, True)
+
+                                effectivePathToDocument = Path.GetDirectoryName(mru.CheckOutPath)
+                                Track("EffectivePathToDocument: " & effectivePathToDocument)
+
+                                Exit For
+                            End If
+                        Next
+
+                    End If
+
+                    If String.IsNullOrEmpty(effectivePathToDocument) Then
+                        effectivePathToDocument = tempDirectory
+                    End If
+
+                End Try
+
+            End If
+
+            ' ActiveWorkbook is read after any SaveAs, so Name and the workbook object passed here
+            ' belong to the saved copy.
+            targetPath = GetPathForDocument(effectivePathToDocument, excelApp.ActiveWorkbook.Name, excelApp.ActiveWorkbook,
+                                            Nothing, False, documentId)
+            Thread.CurrentThread.CurrentCulture = oldCultureInfo
+
+            Track("Result path: " & targetPath)
+            Return targetPath
+        Finally
+            Thread.CurrentThread.CurrentCulture = oldCultureInfo
+        End Try
 
     End Function
 
@@ -321,10 +329,12 @@ Partial Public Class Engine
                     Dim i As GartaNia.Fundamentals.Model.Providers.WebService.Provider
                     i = Provider.Clone
                     Dim result As GartaNiaObjectList(Of UsageLists.MostRecentlyUsedBaseItem)
-                    result = UsageLists.MostRecentlyUsedBaseItem.LoadCheckedOutDocuments(i, True, True, -1)
-
-                    i?.Dispose()
-                    i = Nothing
+                    Try
+                        result = UsageLists.MostRecentlyUsedBaseItem.LoadCheckedOutDocuments(i, True, True, -1)
+                    Finally
+                        i?.Dispose()
+                        i = Nothing
+                    End Try
                     Track("Saerching matching document in CheckedOut list")
                     If Not (result Is Nothing) Then
 
@@ -478,9 +488,12 @@ Partial Public Class Engine
                 Dim result As GartaNiaObjectList(Of UsageLists.MostRecentlyUsedBaseItem)
                 Dim i As GartaNia.Fundamentals.Model.Providers.WebService.Provider
                 i = Provider.Clone
-                result = UsageLists.MostRecentlyUsedBaseItem.LoadCheckedOutDocuments(i, True, True, -1)
-                i?.Dispose()
-                i = Nothing
+                Try
+                    result = UsageLists.MostRecentlyUsedBaseItem.LoadCheckedOutDocuments(i, True, True, -1)
+                Finally
+                    i?.Dispose()
+                    i = Nothing
+                End Try
                 Track("Searching matching document in CheckedOut list")
                 If result IsNot Nothing Then
                     For Each mru As Fundamentals.Model.UsageLists.MostRecentlyUsedDocument In result
