@@ -81,9 +81,13 @@ Partial Public Class Engine
                 ' The checked-out list is loaded through a cloned provider, which is disposed
                 ' right after loading and does not touch the shared Provider.
                 Dim TempProvider As Fundamentals.Model.Providers.WebService.Provider = provider.Clone()
-                Dim CheckedOutDocList As GartaNiaObjectList(Of MostRecentlyUsedBaseItem) = MostRecentlyUsedBaseItem.LoadCheckedOutDocuments(TempProvider, True, True, -1)
-                TempProvider?.Dispose()
-                TempProvider = Nothing
+                Dim CheckedOutDocList As GartaNiaObjectList(Of MostRecentlyUsedBaseItem)
+                Try
+                    CheckedOutDocList = MostRecentlyUsedBaseItem.LoadCheckedOutDocuments(TempProvider, True, True, -1)
+                Finally
+                    TempProvider?.Dispose()
+                    TempProvider = Nothing
+                End Try
                 Track("Searching matching document in CheckedOut list")
                 If Not CheckedOutDocList Is Nothing Then
                     For Each Doc As MostRecentlyUsedDocument In CheckedOutDocList
@@ -194,9 +198,13 @@ Partial Public Class Engine
 
             If IsSourceReadOnly Then
                 Dim TempProvider As Fundamentals.Model.Providers.WebService.Provider = provider.Clone()
-                Dim CheckedOutDocList As GartaNiaObjectList(Of MostRecentlyUsedBaseItem) = MostRecentlyUsedBaseItem.LoadCheckedOutDocuments(TempProvider, True, True, -1)
-                TempProvider?.Dispose()
-                TempProvider = Nothing
+                Dim CheckedOutDocList As GartaNiaObjectList(Of MostRecentlyUsedBaseItem)
+                Try
+                    CheckedOutDocList = MostRecentlyUsedBaseItem.LoadCheckedOutDocuments(TempProvider, True, True, -1)
+                Finally
+                    TempProvider?.Dispose()
+                    TempProvider = Nothing
+                End Try
                 Track("Searching matching document in CheckedOut list")
                 If Not CheckedOutDocList Is Nothing Then
                     For Each Doc As MostRecentlyUsedDocument In CheckedOutDocList
