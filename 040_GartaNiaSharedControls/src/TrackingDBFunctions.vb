@@ -203,7 +203,7 @@ Public Class TrackingDBFunctions
         connection.Open()
 
         ' Runs the procedure in a transaction, so a failure rolls back its changes. That failure
-        ' is then swallowed and neither logged nor rethrown.
+        ' is then rethrown to the caller.
         Dim transaction As SqlTransaction = connection.BeginTransaction
 
         Try
@@ -213,6 +213,7 @@ Public Class TrackingDBFunctions
             transaction.Commit()
         Catch ex As Exception
             transaction.Rollback()
+            Throw
         Finally
             connection.Close()
         End Try
