@@ -53,6 +53,7 @@ Namespace Model.Signing
       SetAttribute(element, "body", Me.Body)
       SetAttribute(element, "disabled", Me.Disabled)
       SetAttribute(element, "messageIdentifier", Me.MessageIdentifier)
+      Return element
     End Function
 
     Public Overloads Shared Function FromXml(provider As Model.Provider, currentElement As System.Xml.XmlElement) As Model.Signing.SigningMessage
