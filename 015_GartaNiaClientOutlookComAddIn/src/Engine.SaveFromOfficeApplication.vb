@@ -299,11 +299,15 @@ Partial Public Class Engine
                     ' after, so Me.Provider is not used for this call.
                     Dim cloneProvider As Global.GartaNia.Fundamentals.Model.Providers.WebService.Provider = Me.Provider.Clone()
 
-                    Dim checkoutdocs = Fundamentals.Model.UsageLists.MostRecentlyUsedBaseItem.LoadCheckedOutDocuments(cloneProvider, True, True, -1)
-                    If (Not cloneProvider Is Nothing) Then
-                        cloneProvider.Dispose()
-                    End If
-                    cloneProvider = Nothing
+                    Dim checkoutdocs As Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.UsageLists.MostRecentlyUsedBaseItem)
+                    Try
+                        checkoutdocs = Fundamentals.Model.UsageLists.MostRecentlyUsedBaseItem.LoadCheckedOutDocuments(cloneProvider, True, True, -1)
+                    Finally
+                        If (Not cloneProvider Is Nothing) Then
+                            cloneProvider.Dispose()
+                        End If
+                        cloneProvider = Nothing
+                    End Try
 
 
                     If Not checkoutdocs Is Nothing Then
