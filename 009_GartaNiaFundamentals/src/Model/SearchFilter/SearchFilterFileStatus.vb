@@ -88,7 +88,7 @@ Public Class SearchFilterFileStatus
         ' parenthesis of the last term, so only the trailing " or " is removed. Ids 3 and 5 give
         ' "((fielddata_status contains (3~~3)) or (fielddata_status contains (5~~5)))".
         statusString = statusString.Trim(" or ".ToCharArray())
-        statusString = "(" & statusString & ")"
+        If statusString.Length > 0 Then statusString = "(" & statusString & ")"
 
       End If
 
@@ -110,8 +110,8 @@ Public Class SearchFilterFileStatus
           Return Nothing
         Else
           For Each fileStatus As FileStatus In _FileStatusList
-            ' Statuses are appended with no separator between them.
-            value &= fileStatus.Status
+            ' Statuses are joined with "; " and keep a trailing separator.
+            value &= fileStatus.Status & "; "
           Next
         End If
 
