@@ -618,7 +618,7 @@ Namespace Model.Providers.Database
       ' CommandBehavior.CloseConnection hands the connection to the returned reader. The
       ' connection opened above stays open until the caller closes the reader. Every public loader
       ' does this in its Finally block through the wrapper's Close.
-      Return ExecuteReaderOwningConnection(Command)
+      Return MetaForms.Field.ExecuteClosingReader(Connection, Command)
     End Function
 
     ''' <summary>
@@ -631,7 +631,7 @@ Namespace Model.Providers.Database
       Command.Parameters.Add("@TableId", SqlDbType.Int).Value = tableId
       Command.CommandType = CommandType.StoredProcedure
       Connection.Open()
-      Return ExecuteReaderOwningConnection(Command)
+      Return MetaForms.Field.ExecuteClosingReader(Connection, Command)
     End Function
 
     ''' <summary>
@@ -643,7 +643,7 @@ Namespace Model.Providers.Database
       Command.Parameters.Add("@LoadExtendedData", SqlDbType.Bit).Value = loadExtendedData
       Command.CommandType = CommandType.StoredProcedure
       Connection.Open()
-      Return ExecuteReaderOwningConnection(Command)
+      Return MetaForms.Field.ExecuteClosingReader(Connection, Command)
     End Function
 
     ''' <summary>
@@ -656,7 +656,7 @@ Namespace Model.Providers.Database
       Command.Parameters.Add("@LoadExtendedData", SqlDbType.Bit).Value = loadExtendedData
       Command.CommandType = CommandType.StoredProcedure
       Connection.Open()
-      Return ExecuteReaderOwningConnection(Command)
+      Return MetaForms.Field.ExecuteClosingReader(Connection, Command)
     End Function
 
     ''' <summary>
@@ -669,7 +669,7 @@ Namespace Model.Providers.Database
       Command.Parameters.Add("@LoadExtendedData", SqlDbType.Bit).Value = loadExtendedData
       Command.CommandType = CommandType.StoredProcedure
       Connection.Open()
-      Return ExecuteReaderOwningConnection(Command)
+      Return MetaForms.Field.ExecuteClosingReader(Connection, Command)
     End Function
 
     ''' <summary>
@@ -685,7 +685,7 @@ Namespace Model.Providers.Database
       Command.Parameters.Add("@userId", SqlDbType.Int).Value = DatabaseProvider.UserId
       Command.CommandType = CommandType.StoredProcedure
       Connection.Open()
-      Return ExecuteReaderOwningConnection(Command)
+      Return MetaForms.Field.ExecuteClosingReader(Connection, Command)
     End Function
 
     ''' <summary>
@@ -706,7 +706,7 @@ Namespace Model.Providers.Database
       Command.Parameters.Add("@UserId", SqlDbType.Int).Value = If(ignorePermissions, 0, DatabaseProvider.UserId)
       Command.CommandType = CommandType.StoredProcedure
       Connection.Open()
-      Return ExecuteReaderOwningConnection(Command)
+      Return MetaForms.Field.ExecuteClosingReader(Connection, Command)
     End Function
 
     ''' <summary>
@@ -718,7 +718,7 @@ Namespace Model.Providers.Database
       Command.Parameters.Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.UserId
       Command.CommandType = CommandType.StoredProcedure
       Connection.Open()
-      Return ExecuteReaderOwningConnection(Command)
+      Return MetaForms.Field.ExecuteClosingReader(Connection, Command)
     End Function
 
     ''' <summary>
@@ -735,21 +735,8 @@ Namespace Model.Providers.Database
       Command.Parameters.Add("@UserId", SqlDbType.Int).Value = DatabaseProvider.UserId
       Command.CommandType = CommandType.StoredProcedure
       Connection.Open()
-      Return ExecuteReaderOwningConnection(Command)
+      Return MetaForms.Field.ExecuteClosingReader(Connection, Command)
 
-    End Function
-
-    ''' <summary>
-    ''' Runs the reader with CloseConnection; if it cannot be created, the open connection is
-    ''' released before the error is passed on.
-    ''' </summary>
-    Private Shared Function ExecuteReaderOwningConnection(ByVal command As SqlCommand) As SqlDataReader
-      Try
-        Return command.ExecuteReader(CommandBehavior.CloseConnection)
-      Catch
-        command.Connection.Dispose()
-        Throw
-      End Try
     End Function
 
     ''' <summary>

@@ -31,7 +31,7 @@ Namespace Model.Providers.Database.MetaForms
     ''' Runs the command as a reader that closes its connection. If the reader cannot be created,
     ''' the connection is closed before the error is passed on.
     ''' </summary>
-    Private Shared Function ExecuteClosingReader(cn As SqlConnection, cmd As SqlCommand) As SqlDataReader
+    Friend Shared Function ExecuteClosingReader(cn As SqlConnection, cmd As SqlCommand) As SqlDataReader
       Try
         Return cmd.ExecuteReader(CommandBehavior.CloseConnection)
       Catch

@@ -90,17 +90,8 @@ Namespace Model.Providers.Database.Web
       cn.Open()
       ' CloseConnection ties the connection's lifetime to the reader. The caller's dr.Close() in
       ' its Finally block is what releases cn once the reader is returned; if execution throws,
-      ' ExecuteReaderOrClose closes cn before the exception propagates.
-      Return ExecuteReaderOrClose(cm)
-    End Function
-
-    Private Function ExecuteReaderOrClose(cm As SqlCommand) As SqlDataReader
-      Try
-        Return cm.ExecuteReader(CommandBehavior.CloseConnection)
-      Catch
-        cm.Connection.Close()
-        Throw
-      End Try
+      ' ExecuteClosingReader closes cn before the exception propagates.
+      Return MetaForms.Field.ExecuteClosingReader(cn, cm)
     End Function
 
     ''' <summary>
@@ -170,7 +161,7 @@ Namespace Model.Providers.Database.Web
       ' The connection is opened only after the command is fully built, so it stays open no longer
       ' than needed before execution.
       cn.Open()
-      Return ExecuteReaderOrClose(cm)
+      Return MetaForms.Field.ExecuteClosingReader(cn, cm)
     End Function
 
     ''' <summary>
@@ -236,7 +227,7 @@ Namespace Model.Providers.Database.Web
       cm.Parameters.Add("@webSiteLayoutId", SqlDbType.Int).Value = webSiteLayoutId
       cm.CommandType = CommandType.StoredProcedure
       cn.Open()
-      Return ExecuteReaderOrClose(cm)
+      Return MetaForms.Field.ExecuteClosingReader(cn, cm)
     End Function
 
     ''' <summary>
@@ -306,7 +297,7 @@ Namespace Model.Providers.Database.Web
       cm.Parameters.Add("@MasterPageId", SqlDbType.Int).Value = masterPageId
       cm.CommandType = CommandType.StoredProcedure
       cn.Open()
-      Return ExecuteReaderOrClose(cm)
+      Return MetaForms.Field.ExecuteClosingReader(cn, cm)
     End Function
 
 
@@ -376,7 +367,7 @@ Namespace Model.Providers.Database.Web
       cm.Parameters.Add("@UserId", SqlDbType.Int).Value = userId
       cm.CommandType = CommandType.StoredProcedure
       cn.Open()
-      Return ExecuteReaderOrClose(cm)
+      Return MetaForms.Field.ExecuteClosingReader(cn, cm)
     End Function
 
     ''' <summary>
@@ -459,7 +450,7 @@ Namespace Model.Providers.Database.Web
       cm.Parameters.Add("@GroupId", SqlDbType.Int).Value = groupId
       cm.CommandType = CommandType.StoredProcedure
       cn.Open()
-      Return ExecuteReaderOrClose(cm)
+      Return MetaForms.Field.ExecuteClosingReader(cn, cm)
     End Function
 
     ''' <summary>
@@ -524,7 +515,7 @@ Namespace Model.Providers.Database.Web
       cm.Parameters.Add("@WebSiteThemeFontFamilyId", SqlDbType.Int).Value = webSiteThemeFontFamilyId
       cm.CommandType = CommandType.StoredProcedure
       cn.Open()
-      Return ExecuteReaderOrClose(cm)
+      Return MetaForms.Field.ExecuteClosingReader(cn, cm)
     End Function
 
     ''' <summary>
@@ -593,7 +584,7 @@ Namespace Model.Providers.Database.Web
       cm.Parameters.Add("@WebSiteType", SqlDbType.Int).Value = webSiteType
       cm.CommandType = CommandType.StoredProcedure
       cn.Open()
-      Return ExecuteReaderOrClose(cm)
+      Return MetaForms.Field.ExecuteClosingReader(cn, cm)
     End Function
 
     ''' <summary>
