@@ -42,12 +42,15 @@ Partial Public Class Engine
                     ' thread culture saved on the line above is put back after the reads.
                     sourceCultureInfo = New CultureInfo(_xlsApp.LanguageSettings.LanguageID(Office.MsoAppLanguageID.msoLanguageIDUI))
                     Thread.CurrentThread.CurrentCulture = sourceCultureInfo
-                    If _xlsApp.ActiveWorkbook Is Nothing Then Return False
-                    path = _xlsApp.ActiveWorkbook.FullName
-                    docDir = _xlsApp.ActiveWorkbook.Path
-                    docName = _xlsApp.ActiveWorkbook.Name
-                    workBookObject = _xlsApp.ActiveWorkbook
-                    Thread.CurrentThread.CurrentCulture = currentCultureInfo
+                    Try
+                        If _xlsApp.ActiveWorkbook Is Nothing Then Return False
+                        path = _xlsApp.ActiveWorkbook.FullName
+                        docDir = _xlsApp.ActiveWorkbook.Path
+                        docName = _xlsApp.ActiveWorkbook.Name
+                        workBookObject = _xlsApp.ActiveWorkbook
+                    Finally
+                        Thread.CurrentThread.CurrentCulture = currentCultureInfo
+                    End Try
                 Case AddinExpress.MSO.ADXOfficeHostApp.WordApp
                     Dim _wordApp As Word.Application = _AddinModule.WordApp
                     Try
@@ -92,7 +95,7 @@ Partial Public Class Engine
                     path = projectApplication.ActiveProject.FullName
                     ' The project name can come back without an extension. ".mpp" is appended so
                     ' that the extension check and the list comparisons below see a file path.
-                    If path.EndsWith(".mpp") = False Then
+                    If path.EndsWith(".mpp", StringComparison.OrdinalIgnoreCase) = False Then
                         path = path & ".mpp"
                     End If
                     docDir = projectApplication.ActiveProject.Path
@@ -243,31 +246,34 @@ Partial Public Class Engine
                             Dim currentCultureInfo As CultureInfo = Thread.CurrentThread.CurrentCulture
                             sourceCultureInfo = New CultureInfo(_xlsApp.LanguageSettings.LanguageID(Office.MsoAppLanguageID.msoLanguageIDUI))
                             Thread.CurrentThread.CurrentCulture = sourceCultureInfo
-                            If _xlsApp.ActiveWorkbook Is Nothing Then
-                                Common.MyApplication.MsgBox_OldStyle(Label.GetLabel("@SKI_OpenWorkbookBeforeSave"), MsgBoxStyle.OkOnly, Nothing)
-                                Exit Sub
-                            Else
-                                ' An empty Path means the workbook has never been saved. The title
-                                ' then stays empty and the lookup of a GartaNia record is skipped
-                                ' further down.
-                                If Not String.IsNullOrEmpty(_xlsApp.ActiveWorkbook.Path) Then
-                                    titleOfPdfFile = _xlsApp.ActiveWorkbook.Name
+                            Try
+                                If _xlsApp.ActiveWorkbook Is Nothing Then
+                                    Common.MyApplication.MsgBox_OldStyle(Label.GetLabel("@SKI_OpenWorkbookBeforeSave"), MsgBoxStyle.OkOnly, Nothing)
+                                    Exit Sub
                                 Else
-                                    titleOfPdfFile = ""
+                                    ' An empty Path means the workbook has never been saved. The title
+                                    ' then stays empty and the lookup of a GartaNia record is skipped
+                                    ' further down.
+                                    If Not String.IsNullOrEmpty(_xlsApp.ActiveWorkbook.Path) Then
+                                        titleOfPdfFile = _xlsApp.ActiveWorkbook.Name
+                                    Else
+                                        titleOfPdfFile = ""
+                                    End If
+                                    importOfficeDocumentForm.SaveOfficeDocumentDelegate = AddressOf GetExcelDocumentPathToSaveAsPDF
+                                    importOfficeDocumentForm.SaveAsPDF_ConvertActiveSheet = True
+                                    titleOfPdfFile = RemoveExtensionFromTitle(titleOfPdfFile, pdfFileExtension)
+                                    saveAsPdfForNewlyCreatedDocument = String.IsNullOrEmpty(_xlsApp.ActiveWorkbook.Path)
+                                    ' The returned path is not used. The call matters only when the
+                                    ' workbook sits on a web path and documentId is zero or negative
+                                    ' (and not SPECIAL_DOCUMENTID); a local copy is then written to
+                                    ' the home directory.
+                                    GetPathForDocument(_xlsApp.ActiveWorkbook.Path, _xlsApp.ActiveWorkbook.Name, _xlsApp.ActiveWorkbook, Nothing, False, documentId)
+                                    importOfficeDocumentForm.DeleteSource = False
+                                    importOfficeDocumentForm.DeleteSourceVisible = False
                                 End If
-                                importOfficeDocumentForm.SaveOfficeDocumentDelegate = AddressOf GetExcelDocumentPathToSaveAsPDF
-                                importOfficeDocumentForm.SaveAsPDF_ConvertActiveSheet = True
-                                titleOfPdfFile = RemoveExtensionFromTitle(titleOfPdfFile, pdfFileExtension)
-                                saveAsPdfForNewlyCreatedDocument = String.IsNullOrEmpty(_xlsApp.ActiveWorkbook.Path)
-                                ' The returned path is not used. The call matters only when the
-                                ' workbook sits on a web path and documentId is zero or negative
-                                ' (and not SPECIAL_DOCUMENTID); a local copy is then written to
-                                ' the home directory.
-                                GetPathForDocument(_xlsApp.ActiveWorkbook.Path, _xlsApp.ActiveWorkbook.Name, _xlsApp.ActiveWorkbook, Nothing, False, documentId)
-                                importOfficeDocumentForm.DeleteSource = False
-                                importOfficeDocumentForm.DeleteSourceVisible = False
-                            End If
-                            Thread.CurrentThread.CurrentCulture = currentCultureInfo
+                            Finally
+                                Thread.CurrentThread.CurrentCulture = currentCultureInfo
+                            End Try
                     End Select
 
                     ' For a saved workbook that was opened from GartaNia, the record's title
