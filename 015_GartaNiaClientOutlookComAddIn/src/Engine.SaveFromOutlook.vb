@@ -93,6 +93,7 @@ Partial Public Class Engine
 
                         If selection IsNot Nothing Then
                             Marshal.ReleaseComObject(selection)
+                            selection = Nothing
                         End If
 
                         If IsAtLeastOneEmailSelected() Then
