@@ -236,7 +236,7 @@ Partial Public Class Engine
             If genericItem Is Nothing Then Exit Sub
 
             Dim id As Integer = nodeId
-            Dim objectTableId As TableId = Convert.NodeTypeToTableId(NodeType.E_Mail)
+            Dim objectTableId As TableId = Convert.NodeTypeToTableId(nodeTypeId)
             Dim linkedObject As GartaNiaObject = GartaNiaObject.LoadGartaniaObjectById(Provider, id, objectTableId)
 
             ConnectionCheck.ConnectionRestored()
