@@ -237,7 +237,7 @@ Partial Public Class Engine
                 Else
                     s = e.ToString()
                 End If
-                Dim msg As New ExceptionMessage(Label.GetLabel("@General_UnknownExceptionOnServer"), e.FullExceptionText, ExceptionMessageDialogImage.Information)
+                Dim msg As New ExceptionMessage(Label.GetLabel("@General_UnknownExceptionOnServer"), s, ExceptionMessageDialogImage.Information)
                 msg.ShowDialog()
                 e.Handled = True
             End If
@@ -426,6 +426,7 @@ Partial Public Class Engine
             ' asynchronous retry. Other failures leave the error state as set above.
             If ex.ToString().ToLower().Contains("doconnect") OrElse ex.ToString().ToLower().Contains("webexception") Then
                 ex = New Exception(Label.GetLabel("Outlook_NetworkProblem") & vbNewLine & vbNewLine & ex.ToString())
+                SetErrorLoadState(ex)
                 Track("StartCheckProcess called: Initialization sub catch")
                 StartCheckProcess(ConnectionCheckMode.Async)
             End If
