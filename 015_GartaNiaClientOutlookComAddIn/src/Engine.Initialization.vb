@@ -47,11 +47,11 @@ Partial Public Class Engine
             ' Each <setting> is matched by its name attribute and read from its first child,
             ' the <value> element. A setting without a name attribute throws here, which ends
             ' the loop in the Catch.
+            ' This is reset once before the loop, so the instance read from a server setting
+            ' is kept for the settings that follow it.
+            MyApplication.GartaNiaInstanceFromSettings = ""
             For Each xnode As XmlNode In xml.GetElementsByTagName("setting")
 
-                ' This is reset for every node, so the lines below see a non-empty instance
-                ' only on an iteration that read a server setting.
-                MyApplication.GartaNiaInstanceFromSettings = ""
                 If xnode.Attributes.GetNamedItem("name").Value = "GartaNiaServer" Then
                     GartaNiaUrl = xnode.ChildNodes(0).InnerText
                     MyApplication.GartaNiaInstanceFromSettings = TakeInstanceName(GartaNiaUrl)
@@ -68,8 +68,8 @@ Partial Public Class Engine
                 ' OfflineStorage receives the value on every iteration, including the empty
                 ' one.
                 Model.Providers.Offline.OfflineStorage.GartaNiaInstanceFromSettings = MyApplication.GartaNiaInstanceFromSettings
-                ' Environment setup and cache folder creation run once for each node that
-                ' yields an instance name.
+                ' Environment setup and cache folder creation run for each node from the one
+                ' that yields an instance name on.
                 If MyApplication.GartaNiaInstanceFromSettings <> "" Then
                     GartaNiaEnvironments.InitializeEnvironment(MyApplication.GartaNiaInstanceFromSettings)
                     Functions.File.CheckExistsOrCreateFolder(CachePath)
@@ -360,7 +360,7 @@ Partial Public Class Engine
             _AddinModule.SaveToDNButton.Caption = OutlookWizard_SaveInGartaNia
             StepOfTry = 90
             _AddinModule.SaveAndSendAdxRibbonButton.Caption = General_SaveInGartaNiaAndSend
-            _AddinModule.SaveAndSendReadAdxRibbonButton.Caption = General_SaveInGartaNiaAndSend & "SaveAndSendReadAdxRibbonButton"
+            _AddinModule.SaveAndSendReadAdxRibbonButton.Caption = General_SaveInGartaNiaAndSend
 
             _AddinModule.PhraseLibraryOutlookRibbonButton.Caption = PL_OpenPhraseLibrary
             StepOfTry = 100
