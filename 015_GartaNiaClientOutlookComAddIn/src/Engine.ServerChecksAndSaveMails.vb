@@ -93,6 +93,9 @@ Partial Public Class Engine
                     Marshal.ReleaseComObject(item)
                     Return True
                 End If
+                If item IsNot Nothing Then
+                    Marshal.ReleaseComObject(item)
+                End If
             Next
             Return False
 
@@ -459,15 +462,15 @@ Partial Public Class Engine
                     Try
                         ' The cast fails when the active window is not an explorer; the exception
                         ' is swallowed and the window state is left as it is.
-                        If CType(OutlookApp.ActiveWindow, Microsoft.Office.Interop.Outlook.ExplorerClass).WindowState = Microsoft.Office.Interop.Outlook.OlWindowState.olMinimized Then
+                        If CType(OutlookApp.ActiveWindow, Microsoft.Office.Interop.Outlook.Explorer).WindowState = Microsoft.Office.Interop.Outlook.OlWindowState.olMinimized Then
                             If Not windowState = Microsoft.Office.Interop.Outlook.OlWindowState.olMinimized Then
-                                CType(OutlookApp.ActiveWindow, Microsoft.Office.Interop.Outlook.ExplorerClass).WindowState = windowState
+                                CType(OutlookApp.ActiveWindow, Microsoft.Office.Interop.Outlook.Explorer).WindowState = windowState
                             Else
-                                CType(OutlookApp.ActiveWindow, Microsoft.Office.Interop.Outlook.ExplorerClass).WindowState = Microsoft.Office.Interop.Outlook.OlWindowState.olMaximized
+                                CType(OutlookApp.ActiveWindow, Microsoft.Office.Interop.Outlook.Explorer).WindowState = Microsoft.Office.Interop.Outlook.OlWindowState.olMaximized
                                 windowState = Microsoft.Office.Interop.Outlook.OlWindowState.olMaximized
                             End If
                         End If
-                        CType(OutlookApp.ActiveWindow, Microsoft.Office.Interop.Outlook.ExplorerClass).WindowState = windowState
+                        CType(OutlookApp.ActiveWindow, Microsoft.Office.Interop.Outlook.Explorer).WindowState = windowState
                     Catch ex As Exception
                     End Try
                 End If
@@ -495,15 +498,15 @@ Partial Public Class Engine
                 ' The same restore rule is applied again once the dialog has closed.
                 If _IsWindowStateChangePossible Then
                     Try
-                        If CType(OutlookApp.ActiveWindow, Microsoft.Office.Interop.Outlook.ExplorerClass).WindowState = Microsoft.Office.Interop.Outlook.OlWindowState.olMinimized Then
+                        If CType(OutlookApp.ActiveWindow, Microsoft.Office.Interop.Outlook.Explorer).WindowState = Microsoft.Office.Interop.Outlook.OlWindowState.olMinimized Then
                             If Not windowState = Microsoft.Office.Interop.Outlook.OlWindowState.olMinimized Then
-                                CType(OutlookApp.ActiveWindow, Microsoft.Office.Interop.Outlook.ExplorerClass).WindowState = windowState
+                                CType(OutlookApp.ActiveWindow, Microsoft.Office.Interop.Outlook.Explorer).WindowState = windowState
                             Else
-                                CType(OutlookApp.ActiveWindow, Microsoft.Office.Interop.Outlook.ExplorerClass).WindowState = Microsoft.Office.Interop.Outlook.OlWindowState.olMaximized
+                                CType(OutlookApp.ActiveWindow, Microsoft.Office.Interop.Outlook.Explorer).WindowState = Microsoft.Office.Interop.Outlook.OlWindowState.olMaximized
                                 windowState = Microsoft.Office.Interop.Outlook.OlWindowState.olMaximized
                             End If
                         End If
-                        CType(OutlookApp.ActiveWindow, Microsoft.Office.Interop.Outlook.ExplorerClass).WindowState = windowState
+                        CType(OutlookApp.ActiveWindow, Microsoft.Office.Interop.Outlook.Explorer).WindowState = windowState
                     Catch ex As Exception
                     End Try
                 End If
@@ -643,7 +646,7 @@ Partial Public Class Engine
         hostType = CType(CInt(_AddinModule.HostApplicationType), AddinExpress.MSO.ADXOfficeHostApp)
         If (hostType = (AddinExpress.MSO.ADXOfficeHostApp.ohaOutlook)) Then
             Try
-                windowState = CType(Me.OutlookApp.ActiveWindow, Microsoft.Office.Interop.Outlook.ExplorerClass).WindowState
+                windowState = CType(Me.OutlookApp.ActiveWindow, Microsoft.Office.Interop.Outlook.Explorer).WindowState
             Catch ex As Exception
                 windowState = Microsoft.Office.Interop.Outlook.OlWindowState.olNormalWindow
                 _IsWindowStateChangePossible = False
@@ -670,7 +673,7 @@ Partial Public Class Engine
             ' Reset before every read, because an earlier failed read set it to False.
             Me._IsWindowStateChangePossible = True
             Try
-                windowState = CType(Me.OutlookApp.ActiveWindow, Microsoft.Office.Interop.Outlook.ExplorerClass).WindowState
+                windowState = CType(Me.OutlookApp.ActiveWindow, Microsoft.Office.Interop.Outlook.Explorer).WindowState
             Catch ex As Exception
                 windowState = Microsoft.Office.Interop.Outlook.OlWindowState.olNormalWindow
                 Me._IsWindowStateChangePossible = False
