@@ -102,6 +102,8 @@ Partial Public Class Engine
 
               Catch inspectorEx As Exception
 
+              Finally
+
                 Try
                   If openInspectors IsNot Nothing Then
                     ReleaseComObject(openInspectors)
@@ -619,8 +621,8 @@ Partial Public Class Engine
 
         ForceConnection = True
 
-        ' Both threads run the same wait-then-save sequence and differ only in
-        ' isCancelEmptyAddress, True here and False in the second thread.
+        ' The first thread runs the wait-then-save sequence and the second thread starts the
+        ' connection, as EmailInformationButton_Click does.
         Dim t1 As New Thread(New ThreadStart(Sub()
                                                SaveFromOfficeApplicationAsync(hostType, windowState, True, False, True, False)
                                              End Sub))
@@ -628,7 +630,7 @@ Partial Public Class Engine
         t1.Start()
 
         Dim t2 As New Thread(New ThreadStart(Sub()
-                                               SaveFromOfficeApplicationAsync(hostType, windowState, True, False, False, False)
+                                               AuthenticationAsync(False)
                                              End Sub))
         t2.SetApartmentState(ApartmentState.STA)
         t2.Start()
