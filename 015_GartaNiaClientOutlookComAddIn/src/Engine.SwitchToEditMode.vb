@@ -38,8 +38,8 @@ Partial Public Class Engine
     ''' <summary>
     ''' Switches the active Office document from read mode to edit mode. The host's file name is
     ''' resolved first, then the document record. The record must pass the source, lock,
-    ''' check-out, permission, extension and version checks. Only then is the document checked
-    ''' out to the current user, saved to the check-out path and dropped from read-mode
+    ''' check-out, permission, extension and version checks. Only then is the document saved to
+    ''' the check-out path, checked out to the current user and dropped from read-mode
     ''' tracking. Every refusal shows a message and exits without changing the record.
     ''' </summary>
     Sub SwitchToEditModeAdxRibbonButton_OnClick(ByVal sender As System.Object, ByVal control As AddinExpress.MSO.IRibbonControl, ByVal pressed As Boolean, ByVal hostType As AddinExpress.MSO.ADXOfficeHostApp)
@@ -294,10 +294,6 @@ Partial Public Class Engine
             End If
         End If
 
-        ' This runs after the OneDrive decision, so the stored check-out path is the same path
-        ' the file is saved to below.
-        GartaniaDocument.SaveCheckOutInfo()
-
         Dim checkoutFolderExistsOrCreated As Boolean = Global.GartaNia.Functions.File.CheckExistsOrCreateFolder(checkOutFolder)
 
         ' When the folder can't be created, nothing is saved and no message is shown. The
@@ -326,13 +322,19 @@ Partial Public Class Engine
                     ' Alerts are off so that an overwrite prompt can't block SaveAs. They are
                     ' turned back on right after.
                     wbExcel.DisplayAlerts = False
-                    ' The workbook keeps its current file format.
-                    wbExcel.ActiveWorkbook.SaveAs(GartaniaDocument.CheckOutPath, wbExcel.ActiveWorkbook.FileFormat, _
-                    Password:=Missing.Value, WriteResPassword:=Missing.Value, _
-                    ReadOnlyRecommended:=False, CreateBackup:=Missing.Value, _
-                    AccessMode:=Excel.XlSaveAsAccessMode.xlNoChange, ConflictResolution:=Missing.Value, AddToMru:=Missing.Value, _
-                    TextCodepage:=Missing.Value, TextVisualLayout:=Missing.Value)
-                    wbExcel.DisplayAlerts = True
+                    Try
+                        ' The workbook keeps its current file format.
+                        wbExcel.ActiveWorkbook.SaveAs(GartaniaDocument.CheckOutPath, wbExcel.ActiveWorkbook.FileFormat, _
+                        Password:=Missing.Value, WriteResPassword:=Missing.Value, _
+                        ReadOnlyRecommended:=False, CreateBackup:=Missing.Value, _
+                        AccessMode:=Excel.XlSaveAsAccessMode.xlNoChange, ConflictResolution:=Missing.Value, AddToMru:=Missing.Value, _
+                        TextCodepage:=Missing.Value, TextVisualLayout:=Missing.Value)
+                    Catch
+                        System.Threading.Thread.CurrentThread.CurrentCulture = currentCultureBackup
+                        Throw
+                    Finally
+                        wbExcel.DisplayAlerts = True
+                    End Try
 
                     ' After the SaveAs, the document gets a changed timestamp property, is
                     ' marked unsaved and saved again, and a file change notice is sent for the
@@ -405,15 +407,19 @@ Partial Public Class Engine
 
                     If oneDrive_CheckOut_Switched Then
                         Try
-                            ' ActiveDocument is accessed late-bound through CObj.
-                            CObj(MSProjectInstance).ActiveDocument.Saved = False
-                            CObj(MSProjectInstance).ActiveDocument.Save()
+                            ' ActiveProject and FileSave are accessed late-bound through CObj.
+                            CObj(MSProjectInstance).ActiveProject.Saved = False
+                            CObj(MSProjectInstance).FileSave()
                             NotifyFileChangedHelper.NotifyFileChanged(GartaniaDocument.CheckOutPath)
                         Catch ex As Exception
                             Gartania.Fundamentals.Model.Log.LogException.LogFromWordAddIn(Provider, "138282: " & vbCrLf & ex.ToString(), True)
                         End Try
                     End If
             End Select
+
+            ' The check-out info is persisted only after the save above has written the file to
+            ' the stored check-out path.
+            GartaniaDocument.SaveCheckOutInfo()
 
             ' This runs only when the save above returned without an exception. The MRU cache
             ' is flagged for a reload and the ribbon is refreshed to show edit mode.
