@@ -70,15 +70,17 @@ Partial Public Class Engine
                 ' thread's culture is restored after the save. Keep the save between the switch
                 ' and the restore.
                 System.Threading.Thread.CurrentThread.CurrentCulture = uiCulture
+                Try
+                    Excel_ExitEditMode(excelApp)
 
-                Excel_ExitEditMode(excelApp)
-
-                ' Alerts are off so an overwrite prompt cannot stop the SaveAs. They are switched
-                ' back on right after the save.
-                excelApp.DisplayAlerts = False
-                excelApp.ActiveWorkbook.SaveAs(currentDoc.CheckOutPath, excelApp.ActiveWorkbook.FileFormat, , , False, , Excel.XlSaveAsAccessMode.xlNoChange)
-                excelApp.DisplayAlerts = True
-                System.Threading.Thread.CurrentThread.CurrentCulture = currentUiCulture
+                    ' Alerts are off so an overwrite prompt cannot stop the SaveAs. They are switched
+                    ' back on right after the save.
+                    excelApp.DisplayAlerts = False
+                    excelApp.ActiveWorkbook.SaveAs(currentDoc.CheckOutPath, excelApp.ActiveWorkbook.FileFormat, , , False, , Excel.XlSaveAsAccessMode.xlNoChange)
+                Finally
+                    excelApp.DisplayAlerts = True
+                    System.Threading.Thread.CurrentThread.CurrentCulture = currentUiCulture
+                End Try
             Case ADXOfficeHostApp.ohaWord
                 Dim wordApplication As Word.Application = _AddinModule.WordApp()
                 Dim ActiveDoc As Word.Document
@@ -192,7 +194,7 @@ Partial Public Class Engine
             Try
                 ' The cast only succeeds when the active window is an explorer. For any other
                 ' window, the window state is left unchanged.
-                explorerWindowState = CType(OutlookApp.ActiveWindow(), ExplorerClass).WindowState
+                explorerWindowState = CType(OutlookApp.ActiveWindow(), Explorer).WindowState
             Catch ex As Exception
                 _IsWindowStateChangePossible = False
             End Try
@@ -206,7 +208,7 @@ Partial Public Class Engine
             If hostApplication = ADXOfficeHostApp.ohaOutlook Then
                 _IsWindowStateChangePossible = True
                 Try
-                    explorerWindowState = CType(OutlookApp.ActiveWindow(), ExplorerClass).WindowState
+                    explorerWindowState = CType(OutlookApp.ActiveWindow(), Explorer).WindowState
                 Catch ex As Exception
                     _IsWindowStateChangePossible = False
                 End Try
@@ -216,13 +218,17 @@ Partial Public Class Engine
             SaveFromOfficeApplication(hostApplication)
         Else
             ' If there is no connection yet, one STA thread waits for it and attaches the item
-            ' version. A second STA thread runs this handler again from the start.
+            ' version. A second STA thread waits for the first and, once connected, runs this
+            ' handler again from the start.
             If Not ConnectionEstablished Then
                 ForceConnection = True
                 Dim expandAsyncThread As New Thread(Sub() AttachGartaNiaItemAsync(hostApplication, AttachmentType.ItemVersion))
                 expandAsyncThread.SetApartmentState(ApartmentState.STA)
                 expandAsyncThread.Start()
-                Dim attachItemThread As New Thread(Sub() SaveAndSendAdxRibbonButton_OnClick(sender, control, pressed))
+                Dim attachItemThread As New Thread(Sub()
+                                                       expandAsyncThread.Join()
+                                                       If ConnectionEstablished Then SaveAndSendAdxRibbonButton_OnClick(sender, control, pressed)
+                                                   End Sub)
                 attachItemThread.SetApartmentState(ApartmentState.STA)
                 attachItemThread.Start()
             End If
@@ -267,7 +273,10 @@ Partial Public Class Engine
                 Dim expandAsyncThread As New Thread(Sub() AttachGartaNiaItemAsync(hostApplicationType, attachmentType))
                 expandAsyncThread.SetApartmentState(ApartmentState.STA)
                 expandAsyncThread.Start()
-                Dim attachItemThread As New Thread(Sub() AttachGartaNiaItem_OnClick(sender, control, pressed, attachmentType))
+                Dim attachItemThread As New Thread(Sub()
+                                                       expandAsyncThread.Join()
+                                                       If ConnectionEstablished AndAlso hostApplicationType <> ADXOfficeHostApp.ohaOutlook Then AttachGartaNiaItem_OnClick(sender, control, pressed, attachmentType)
+                                                   End Sub)
                 attachItemThread.SetApartmentState(ApartmentState.STA)
                 attachItemThread.Start()
             End If
@@ -417,6 +426,7 @@ Partial Public Class Engine
         ' convert".
         If excelApp.ActiveWorkbook Is Nothing Then
             MyApplication.MsgBox_OldStyle(Label.GetLabel("@SKI_OpenWorkbookBeforeSave"))
+            System.Threading.Thread.CurrentThread.CurrentCulture = currenttUiCulture
             Return ""
         Else
 
