@@ -272,12 +272,14 @@ Partial Public Class Engine
                 ConnectionCheck.ConnectionLost()
             End If
             ' When the flag is already set, the unresponsive-server message is not shown again and
-            ' the flag is cleared for the next call. Otherwise the message appears only for an
-            ' endpoint-not-found inner exception.
+            ' the flag is cleared for the next call. Otherwise the message appears for an
+            ' endpoint-not-found inner exception, and any other error shows its full text.
             If OutlookComAddIn.ExceptionHandler.IsEndPointNotFoundException Then
                 OutlookComAddIn.ExceptionHandler.IsEndPointNotFoundException = False
             ElseIf ex.InnerException IsNot Nothing AndAlso TypeOf ex.InnerException Is ServiceModel.EndpointNotFoundException Then
                 MyApplication.MsgBox_Old(Label.GetLabel("@General_GartaNiaServerUnresponsive"), MsgBoxStyle.Critical, "GartaNia")
+            Else
+                MyApplication.MsgBox(ex.ToString(), MsgBoxStyle.OkOnly, Nothing, Nothing, "")
             End If
         Finally
             ' The COM references are released in the reverse order of acquisition, and finalizers
