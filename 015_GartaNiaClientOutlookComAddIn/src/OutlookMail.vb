@@ -117,6 +117,10 @@ Partial Public Class OutlookMail
 
                         _Deleted = deleteFolder.EntryID = parent.EntryID
 
+                        If deleteFolder IsNot Nothing Then
+                            Marshal.ReleaseComObject(deleteFolder)
+                        End If
+
                         If parent IsNot Nothing Then
                             Marshal.ReleaseComObject(parent)
                         End If
@@ -403,6 +407,8 @@ Partial Public Class OutlookMail
                             End Try
 
                             _Recipients.Add(New Common.OutlookRecipient(recipient.Name, recipient.Address, recipientAddress, recipient.Type))
+
+                            Marshal.ReleaseComObject(recipient)
 
                         Next
                     End If
@@ -1188,6 +1194,7 @@ Partial Public Class OutlookMail
                 If (Recipients.Item(i).Address Is Nothing OrElse Not Recipients.Item(i).Address.ToLower.StartsWith("/o=")) Then
 
                     foundRecipient = Recipients.Item(i)
+                    Exit For
                 End If
             Next
         End If
@@ -1206,6 +1213,7 @@ Partial Public Class OutlookMail
                 If recipientAddressIsILDAP Then
 
                     foundRecipient = Recipients.Item(i)
+                    Exit For
                 End If
             Next
         End If
@@ -1395,7 +1403,7 @@ Partial Public Class OutlookMail
                                 End If
 
                             Else
-                                filename = "Attachment" & Now.ToString
+                                filename = "Attachment" & Now.ToString("yyyyMMddHHmmss")
                             End If
                             attachmentToAdd.IsEmbedded = isEmbedded
                         Catch
@@ -1425,7 +1433,7 @@ Partial Public Class OutlookMail
                                 Dim newDirectoryName = Guid.NewGuid.ToString
                                 Dim tempFolderName As String = Path.Combine($"{userHomeDirectory}\GartaNia\Read Only", newDirectoryName)
                                 CheckExistsOrCreateFolder(tempFolderName)
-                                Dim tempFile As String = Path.Combine(tempFolderName, filenameWhitoutExtension & "." & extension)
+                                Dim tempFile As String = Path.Combine(tempFolderName, filenameWhitoutExtension & extension)
                                 DeleteFile(tempFile, Nothing)
                                 attachmentToAdd.OutlookAttachment.SaveAsFile(tempFile)
                                 attachmentToAdd.FileLocation = tempFile
