@@ -117,6 +117,7 @@ Partial Public Class Engine
                     Marshal.WriteInt32(UsageIntPtr, AddInUsageParam)
                     _AddinModule.SendMessage(_AddinModule.SHOW_RIBBON_MESSAGE, UsageIntPtr, IntPtr.Zero)
                 Else
+                    ConnectionCheckInProgress = False
                     Exit Sub
                 End If
             Catch ex As Exception
@@ -309,6 +310,9 @@ Partial Public Class Engine
 
         Catch ex As Exception
             Track("ConnectionCheckBackgroundWorker_DoWork. Exception " & ex.ToString)
+            ConnectionCheckInProgress = False
+            Dim failedArgs As New System.ComponentModel.RunWorkerCompletedEventArgs(False, Nothing, False)
+            ConnectionCheckBackgroundWorker_RunWorkerCompleted(Nothing, failedArgs)
         End Try
 
     End Sub
