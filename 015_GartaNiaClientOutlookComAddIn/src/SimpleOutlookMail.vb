@@ -314,13 +314,15 @@ Public Class SimpleOutlookMail
 									recipientEMailAddress = GetLdapEmailAddress(outlookApplication, recipient.Address, True)
 								ElseIf String.IsNullOrEmpty(recipient.Address) Then
 
-									If recipient.AddressEntry Is Nothing OrElse String.IsNullOrEmpty(recipient.AddressEntry.Address) Then
+									Dim addressEntry As Outlook.AddressEntry = recipient.AddressEntry
+									If addressEntry Is Nothing OrElse String.IsNullOrEmpty(addressEntry.Address) Then
 										recipientEMailAddress = ""
-									ElseIf recipient.AddressEntry.Address.ToLower().StartsWith("/o=") Then
-										recipientEMailAddress = GetLdapEmailAddress(outlookApplication, recipient.AddressEntry.Address, True)
+									ElseIf addressEntry.Address.ToLower().StartsWith("/o=") Then
+										recipientEMailAddress = GetLdapEmailAddress(outlookApplication, addressEntry.Address, True)
 									Else
-										recipientEMailAddress = recipient.AddressEntry.Address
+										recipientEMailAddress = addressEntry.Address
 									End If
+									If addressEntry IsNot Nothing Then Marshal.ReleaseComObject(addressEntry)
 								Else
 									recipientEMailAddress = recipient.Address
 								End If
@@ -331,6 +333,7 @@ Public Class SimpleOutlookMail
 							End Try
 
 							_RecipientsList.Add(New Common.OutlookRecipient(recipient.Name, recipient.Address, recipientEMailAddress, recipient.Type))
+							If recipient IsNot Nothing Then Marshal.ReleaseComObject(recipient)
 						Next
 					End If
 
@@ -338,7 +341,7 @@ Public Class SimpleOutlookMail
                        ' holding them.
                        If newMail IsNot Nothing Then Marshal.ReleaseComObject(newMail)
                        If outlookRecipients IsNot Nothing Then Marshal.ReleaseComObject(outlookRecipients)
-                       If value IsNot Nothing Then Marshal.ReleaseComObject(value)
+                       If value IsNot Nothing AndAlso value IsNot outlookRecipients Then Marshal.ReleaseComObject(value)
                        If outlookApplication IsNot Nothing Then Marshal.ReleaseComObject(outlookApplication)
 
                        newMail = Nothing
@@ -586,13 +589,15 @@ Public Class SimpleOutlookMail
                                recipientEMailAddress = GetLdapEmailAddress(outlookApplication, recipient.Address, checkWithLDAP)
                            ElseIf String.IsNullOrEmpty(recipient.Address) Then
 
-                               If recipient.AddressEntry Is Nothing OrElse String.IsNullOrEmpty(recipient.AddressEntry.Address) Then
+                               Dim addressEntry As Outlook.AddressEntry = recipient.AddressEntry
+                               If addressEntry Is Nothing OrElse String.IsNullOrEmpty(addressEntry.Address) Then
                                    recipientEMailAddress = ""
-                               ElseIf recipient.AddressEntry.Address.ToLower.StartsWith("/o=") Then
-                                   recipientEMailAddress = GetLdapEmailAddress(outlookApplication, recipient.AddressEntry.Address, checkWithLDAP)
+                               ElseIf addressEntry.Address.ToLower.StartsWith("/o=") Then
+                                   recipientEMailAddress = GetLdapEmailAddress(outlookApplication, addressEntry.Address, checkWithLDAP)
                                Else
-                                   recipientEMailAddress = recipient.AddressEntry.Address
+                                   recipientEMailAddress = addressEntry.Address
                                End If
+                               If addressEntry IsNot Nothing Then Marshal.ReleaseComObject(addressEntry)
 
                            Else
                                recipientEMailAddress = recipient.Address
@@ -606,6 +611,8 @@ Public Class SimpleOutlookMail
                    Next
                Finally
                    Marshal.ReleaseComObject(Recipients)
+                   _Recipients = Nothing
+                   _TriedToLoadRecipients = False
                End Try
            End If
 
