@@ -29,11 +29,11 @@ Public MustInherit Class EmailContent
 #Region "Protected Constants"
     Protected Const APPLICATION_NAME As String = "GartaNia"
     ''' <summary>
-    ''' These are Shared but set by every constructor, so the last instance built decides the
-    ''' language of the task type text for all instances.
+    ''' These are kept per thread and set by the constructor and again by Render, so the task
+    ''' type text follows the language of the instance being rendered.
     ''' </summary>
-    Protected Shared INTERNAL_TASK As String
-    Protected Shared PRIVATE_TASK As String
+    <ThreadStatic()> Protected Shared INTERNAL_TASK As String
+    <ThreadStatic()> Protected Shared PRIVATE_TASK As String
     Protected Const EMPTY_CELL_TEXT As String = "        "
 #End Region
 
@@ -44,6 +44,7 @@ Public MustInherit Class EmailContent
     Private _Controls As List(Of HtmlElement)
     Private _User As UserInformation
     Private _WebServer As String
+    Private _LanguageId As Integer
 
 #End Region
 
@@ -73,6 +74,7 @@ Public MustInherit Class EmailContent
         ' A null webServer throws here, before anything else is set up.
         Me.WebServer = CheckCorrectWebServerAddress(webServer)
 
+        _LanguageId = languageId
         INTERNAL_TASK = Label.GetLabel("@ns_InternalTask", languageId)
         PRIVATE_TASK = Label.GetLabel("@ns_PrivateTask", languageId)
 
@@ -113,6 +115,8 @@ Public MustInherit Class EmailContent
 
     Public Sub Render(ByVal writer As TextWriter)
         writer.Write("<html>")
+        INTERNAL_TASK = Label.GetLabel("@ns_InternalTask", _LanguageId)
+        PRIVATE_TASK = Label.GetLabel("@ns_PrivateTask", _LanguageId)
         FillTable()
         For Each ctrl As HtmlElement In _Controls
             writer.Write(ctrl.Render())
