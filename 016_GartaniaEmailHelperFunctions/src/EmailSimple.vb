@@ -37,7 +37,7 @@ Public Class EmailSimple
 			' the assignee; otherwise it is the creator.
 			If User.UserId = Notification.CreatedBy.UserId Then
 				userinfo = Notification.AssignedTo
-				If String.IsNullOrEmpty(userinfo.DisplayName) Then
+				If userinfo IsNot Nothing AndAlso String.IsNullOrEmpty(userinfo.DisplayName) Then
 					' This writes the recipient's name into the notification's own AssignedTo
 					' object, so the name stays there after the mail is built.
 					userinfo.DisplayName = User.DisplayName
@@ -66,7 +66,7 @@ Public Class EmailSimple
 		Dim maintable = GetMainTable()
 		Dim firstRow = New EmailContent.HtmlTableRow
 		Dim cell = New EmailContent.HtmlTableCell
-		cell.InnerHtml = FirstRowText.Replace(":", ".") & " " & LastRowText & "<br><br>"
+		cell.InnerHtml = If(FirstRowText, String.Empty).Replace(":", ".") & " " & LastRowText & "<br><br>"
 		firstRow.AddCell(cell)
 		maintable.AddRow(firstRow)
 
