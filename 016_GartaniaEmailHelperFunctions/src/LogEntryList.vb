@@ -94,7 +94,7 @@ Public Class LogEntryList
 
     Protected Overrides ReadOnly Property FirstRowText As String
         Get
-            Return GetLabel("@General_ListOfLogEntries", ItemName)
+            Return GetLabel("@General_ListOfLogEntries", System.Net.WebUtility.HtmlEncode(ItemName))
         End Get
     End Property
 
