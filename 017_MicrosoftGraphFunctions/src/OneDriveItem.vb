@@ -165,9 +165,12 @@ End Property
             Try
                 Dim request As HttpWebRequest = WebRequest.Create(url)
                 request.Method = "GET"
-                Dim response As HttpWebResponse = request.GetResponse()
-                image = New Bitmap(response.GetResponseStream())
-                response.Close()
+                Using response As HttpWebResponse = request.GetResponse()
+                    Dim buffer As New MemoryStream()
+                    response.GetResponseStream().CopyTo(buffer)
+                    buffer.Position = 0
+                    image = New Bitmap(buffer)
+                End Using
             Catch ex As Exception
             End Try
         End If
