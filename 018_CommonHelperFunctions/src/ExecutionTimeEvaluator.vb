@@ -67,12 +67,12 @@ Public Class ExecutionTimeEvaluator
     Public ReadOnly Property TimeToFinish() As TimeSpan
         Get
             Dim r As Integer
-            ' This is floating division followed by CInt, which rounds half to even: 25 / 10 = 2.5
-            ' gives 2, and 35 / 10 = 3.5 gives 4. A zero PackageSize makes CInt throw
+            ' This is floating division rounded up: 25 / 10 = 2.5 gives 3, and 30 / 10 = 3 gives 3.
+            ' A zero PackageSize makes CInt throw
             ' OverflowException.
-            Dim numberOfRuns As Integer = CInt(NumberOfItems / PackageSize)
+            Dim numberOfRuns As Integer = CInt(Math.Ceiling(NumberOfItems / PackageSize))
 
-            r = numberOfRuns + 1
+            r = numberOfRuns
             If PackageExecutionTime.Count > 0 Then
                 Dim durationInMilliSeconds As Long
                 durationInMilliSeconds = CLng(PackageExecutionTime.Average(Function(pair) pair.Value))
@@ -91,17 +91,18 @@ Public Class ExecutionTimeEvaluator
             Dim timeToFinish As TimeSpan = Me.TimeToFinish
             If timeToFinish.TotalMilliseconds = 0 Then
                 Return Label.GetLabel("@General_Calculating")
-            ElseIf timeToFinish.Minutes < 1 Then
+            ElseIf timeToFinish.TotalMinutes < 1 Then
                 Return Label.GetLabel("@General_LessThanAMinute")
             Else
                 Dim secondsText = Label.GetLabel("@general_seconds").ToLower
                 Dim minutesText As String
-                If timeToFinish.Minutes = 1 Then
+                Dim totalMinutes As Integer = CInt(Math.Floor(timeToFinish.TotalMinutes))
+                If totalMinutes = 1 Then
                     minutesText = Label.GetLabel("@General_Minute").ToLower
                 Else
                     minutesText = Label.GetLabel("@general_minutes").ToLower
                 End If
-                Return String.Format("{0} {1} {2} {3}", timeToFinish.Minutes, minutesText, timeToFinish.Seconds, secondsText)
+                Return String.Format("{0} {1} {2} {3}", totalMinutes, minutesText, timeToFinish.Seconds, secondsText)
             End If
         End Get
     End Property
