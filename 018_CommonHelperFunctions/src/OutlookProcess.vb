@@ -25,8 +25,10 @@ Public Class OutlookProcess
         ' Any start failure is swallowed, including an empty path when no registry entry was
         ' found, so callers get no result.
         Try
-            Dim p = New Process()
-            Process.Start(info)
+            Using p = New Process()
+                p.StartInfo = info
+                p.Start()
+            End Using
         Catch ex As Exception
 
         End Try
@@ -44,9 +46,11 @@ Public Class OutlookProcess
         ' If the key opens at the plain path, that path is used; otherwise the Wow6432Node path is
         ' read. An open that throws is retried once with a leading backslash.
         Try
-            If Not Registry.LocalMachine.OpenSubKey(outlookShortcutKey) Is Nothing Then
-                is64Bit = True
-            End If
+            Using plainKey = Registry.LocalMachine.OpenSubKey(outlookShortcutKey)
+                If Not plainKey Is Nothing Then
+                    is64Bit = True
+                End If
+            End Using
         Catch ex As Exception
             Try
                 If Not Registry.LocalMachine.OpenSubKey("\\" & outlookShortcutKey) Is Nothing Then
@@ -75,7 +79,9 @@ Public Class OutlookProcess
             If regOutlook Is Nothing Then
                 Return String.Empty
             Else
-                Return regOutlook.GetValue("").ToString()
+                Using regOutlook
+                    Return regOutlook.GetValue("").ToString()
+                End Using
             End If
         End If
     End Function
