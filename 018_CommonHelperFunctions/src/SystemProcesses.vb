@@ -20,6 +20,10 @@ Public Class SystemProcesses
 
                 End Try
             Next
+
+            For Each p In processes
+                If p IsNot processFound Then p.Dispose()
+            Next
         Catch ex As Exception
 
         End Try
