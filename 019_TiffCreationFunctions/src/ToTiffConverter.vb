@@ -137,6 +137,9 @@ Public Class ToTiffConverter
         Try
             If buf.EndsWith(".msg") OrElse buf.EndsWith(".eml") Then
                 Dim res As Boolean = ConvertMsg(resourceFileName, resultPath, True)
+                If Not res AndAlso Not System.IO.File.Exists(resultFileName) Then
+                    archDocument.Converted = False
+                End If
                 documentXML = DocumentsCollection.ToXMLString()
                 Return res
             ElseIf buf.EndsWith(".pptx") Then
@@ -205,10 +208,11 @@ Public Class ToTiffConverter
     End Sub
 
     Private Shared Sub ConvertPdfEx(ByVal sourceFile As String, ByVal resultFilename As String, ByVal resolution As Integer)
-        Dim pdf As New Aspose.Pdf.Facades.PdfConverter()
-        pdf.BindPdf(sourceFile)
-        pdf.Resolution = New Aspose.Pdf.Devices.Resolution(resolution)
-        pdf.SaveAsTIFF(resultFilename, Aspose.Pdf.Devices.CompressionType.LZW)
+        Using pdf As New Aspose.Pdf.Facades.PdfConverter()
+            pdf.BindPdf(sourceFile)
+            pdf.Resolution = New Aspose.Pdf.Devices.Resolution(resolution)
+            pdf.SaveAsTIFF(resultFilename, Aspose.Pdf.Devices.CompressionType.LZW)
+        End Using
     End Sub
 
     Private Shared Sub ConvertXlsSimple(sourceFile As String)
@@ -401,9 +405,9 @@ Public Class ToTiffConverter
                 ths.SetApartmentState(ApartmentState.STA)
                 ths.Start()
 
-                ' Polls once a second until the render thread leaves the Running state, then
+                ' Polls once a second until the render thread has ended, then
                 ' reads the result from the shared fields.
-                While ths.ThreadState = Threading.ThreadState.Running
+                While ths.IsAlive
                     Thread.Sleep(1000)
                 End While
 
@@ -502,82 +506,99 @@ Public Class ToTiffConverter
         Dim source As System.Drawing.Image = Nothing
         ' Get the bitmap.
         source = System.Drawing.Image.FromFile(sourceFile)
-        ' Save as TIFF.
-        source.Save(resultFile, System.Drawing.Imaging.ImageFormat.Tiff)
-        If Not source Is Nothing Then
-            source.Dispose()
-        End If
+        Try
+            ' Save as TIFF.
+            source.Save(resultFile, System.Drawing.Imaging.ImageFormat.Tiff)
+        Finally
+            If Not source Is Nothing Then
+                source.Dispose()
+            End If
+        End Try
     End Sub
 
     Private Sub ConvertTifToTif(sourceFile As String, resultFile As String)
         Dim objImage As System.Drawing.Image = Nothing
         ' Get the bitmap.
         objImage = System.Drawing.Image.FromFile(sourceFile)
-        If Not objImage Is Nothing Then
-            Dim FrameCount As Integer = objImage.GetFrameCount(FrameDimension.Page)
-            ' A single-page TIFF is only re-encoded with LZW compression. The frame-by-frame
-            ' path below is used only for multi-page files.
-            If FrameCount = 1 Then
-                Dim info As ImageCodecInfo = GetEncoderInfo("image/tiff")
-                ' Save the TIFF with a different compression method. Use
-                ' the LZW compression.
-                Dim myEncoder As System.Drawing.Imaging.Encoder = System.Drawing.Imaging.Encoder.Compression
-                Dim myEncoderParameters As New EncoderParameters(1)
-                Dim myEncoderParameter As New EncoderParameter(myEncoder, Fix(EncoderValue.CompressionLZW))
-                myEncoderParameters.Param(0) = myEncoderParameter
-                objImage.Save(resultFile, info, myEncoderParameters)
-                If Not objImage Is Nothing Then
-                    objImage.Dispose()
+        Dim bmp As System.Drawing.Image = Nothing
+        Dim img As System.Drawing.Image = Nothing
+        Try
+            If Not objImage Is Nothing Then
+                Dim FrameCount As Integer = objImage.GetFrameCount(FrameDimension.Page)
+                ' A single-page TIFF is only re-encoded with LZW compression. The frame-by-frame
+                ' path below is used only for multi-page files.
+                If FrameCount = 1 Then
+                    Dim info As ImageCodecInfo = GetEncoderInfo("image/tiff")
+                    ' Save the TIFF with a different compression method. Use
+                    ' the LZW compression.
+                    Dim myEncoder As System.Drawing.Imaging.Encoder = System.Drawing.Imaging.Encoder.Compression
+                    Dim myEncoderParameters As New EncoderParameters(1)
+                    Dim myEncoderParameter As New EncoderParameter(myEncoder, Fix(EncoderValue.CompressionLZW))
+                    myEncoderParameters.Param(0) = myEncoderParameter
+                    objImage.Save(resultFile, info, myEncoderParameters)
+                    If Not objImage Is Nothing Then
+                        objImage.Dispose()
+                    End If
+                    Return
                 End If
-                Return
-            End If
-            Dim stream As New MemoryStream()
-            ' A Bitmap copy takes only the active frame, so page 0 is selected first to become
-            ' page 1 of the output.
-            objImage.SelectActiveFrame(FrameDimension.Page, 0)
-            Dim bmp As System.Drawing.Image = New Bitmap(objImage)
-            bmp.Save(stream, ImageFormat.Tiff)
-
-            Dim img As System.Drawing.Image = System.Drawing.Image.FromStream(stream)
-            Dim tiffCodecInfo As System.Drawing.Imaging.ImageCodecInfo = GetEncoderInfo("image/tiff")
-
-            Dim EncoderParams As System.Drawing.Imaging.EncoderParameters = New System.Drawing.Imaging.EncoderParameters(2)
-            ' 2 is EncoderValue.CompressionLZW and 18 is EncoderValue.MultiFrame. This Save
-            ' starts a multi-page TIFF with the first page.
-            Dim EncoderParam As System.Drawing.Imaging.EncoderParameter = New System.Drawing.Imaging.EncoderParameter(System.Drawing.Imaging.Encoder.Compression, 2L)
-            EncoderParams.Param(0) = EncoderParam
-            EncoderParam = New System.Drawing.Imaging.EncoderParameter(System.Drawing.Imaging.Encoder.SaveFlag, 18L)
-            EncoderParams.Param(1) = EncoderParam
-            img.Save(resultFile, tiffCodecInfo, EncoderParams)
-            If Not bmp Is Nothing Then
-                bmp.Dispose()
-            End If
-            For i As Integer = 1 To FrameCount - 1
-                EncoderParams = New System.Drawing.Imaging.EncoderParameters(2)
-                ' 23 is EncoderValue.FrameDimensionPage. Each SaveAdd appends one further page
-                ' with LZW compression.
-                EncoderParam = New System.Drawing.Imaging.EncoderParameter(System.Drawing.Imaging.Encoder.SaveFlag, 23L)
-                EncoderParams.Param(0) = EncoderParam
-                EncoderParam = New System.Drawing.Imaging.EncoderParameter(System.Drawing.Imaging.Encoder.Compression, 2L)
-                EncoderParams.Param(1) = EncoderParam
-                ' Selects page i before copying, so the pages keep their source order.
-                objImage.SelectActiveFrame(FrameDimension.Page, i)
+                Dim stream As New MemoryStream()
+                ' A Bitmap copy takes only the active frame, so page 0 is selected first to become
+                ' page 1 of the output.
+                objImage.SelectActiveFrame(FrameDimension.Page, 0)
                 bmp = New Bitmap(objImage)
-                img.SaveAdd(bmp, EncoderParams)
+                bmp.Save(stream, ImageFormat.Tiff)
+
+                img = System.Drawing.Image.FromStream(stream)
+                Dim tiffCodecInfo As System.Drawing.Imaging.ImageCodecInfo = GetEncoderInfo("image/tiff")
+
+                Dim EncoderParams As System.Drawing.Imaging.EncoderParameters = New System.Drawing.Imaging.EncoderParameters(2)
+                ' 2 is EncoderValue.CompressionLZW and 18 is EncoderValue.MultiFrame. This Save
+                ' starts a multi-page TIFF with the first page.
+                Dim EncoderParam As System.Drawing.Imaging.EncoderParameter = New System.Drawing.Imaging.EncoderParameter(System.Drawing.Imaging.Encoder.Compression, 2L)
+                EncoderParams.Param(0) = EncoderParam
+                EncoderParam = New System.Drawing.Imaging.EncoderParameter(System.Drawing.Imaging.Encoder.SaveFlag, 18L)
+                EncoderParams.Param(1) = EncoderParam
+                img.Save(resultFile, tiffCodecInfo, EncoderParams)
                 If Not bmp Is Nothing Then
                     bmp.Dispose()
                 End If
-            Next
-            EncoderParams = New System.Drawing.Imaging.EncoderParameters(1)
+                For i As Integer = 1 To FrameCount - 1
+                    EncoderParams = New System.Drawing.Imaging.EncoderParameters(2)
+                    ' 23 is EncoderValue.FrameDimensionPage. Each SaveAdd appends one further page
+                    ' with LZW compression.
+                    EncoderParam = New System.Drawing.Imaging.EncoderParameter(System.Drawing.Imaging.Encoder.SaveFlag, 23L)
+                    EncoderParams.Param(0) = EncoderParam
+                    EncoderParam = New System.Drawing.Imaging.EncoderParameter(System.Drawing.Imaging.Encoder.Compression, 2L)
+                    EncoderParams.Param(1) = EncoderParam
+                    ' Selects page i before copying, so the pages keep their source order.
+                    objImage.SelectActiveFrame(FrameDimension.Page, i)
+                    bmp = New Bitmap(objImage)
+                    img.SaveAdd(bmp, EncoderParams)
+                    If Not bmp Is Nothing Then
+                        bmp.Dispose()
+                    End If
+                Next
+                EncoderParams = New System.Drawing.Imaging.EncoderParameters(1)
 
-            ' 20 is EncoderValue.Flush. It closes the multi-frame file and must come after the
-            ' last SaveAdd.
-            EncoderParam = New System.Drawing.Imaging.EncoderParameter(System.Drawing.Imaging.Encoder.SaveFlag, 20L)
-            EncoderParams.Param(0) = EncoderParam
-            img.SaveAdd(EncoderParams)
-            img.Dispose()
-            objImage.Dispose()
-        End If
+                ' 20 is EncoderValue.Flush. It closes the multi-frame file and must come after the
+                ' last SaveAdd.
+                EncoderParam = New System.Drawing.Imaging.EncoderParameter(System.Drawing.Imaging.Encoder.SaveFlag, 20L)
+                EncoderParams.Param(0) = EncoderParam
+                img.SaveAdd(EncoderParams)
+                img.Dispose()
+                objImage.Dispose()
+            End If
+        Finally
+            If Not bmp Is Nothing Then
+                bmp.Dispose()
+            End If
+            If Not img Is Nothing Then
+                img.Dispose()
+            End If
+            If Not objImage Is Nothing Then
+                objImage.Dispose()
+            End If
+        End Try
     End Sub
 
     ''' <summary>
