@@ -50,6 +50,10 @@ Public Class AddPropertyForm
     ' DataType into it.
     [Property] = editedProperty
     WorkflowVersionPropertyBindingSource.DataSource = [Property]
+    ' The name reaches the property only when OK is accepted.
+    For Each nameBinding As System.Windows.Forms.Binding In PropertyNameTextBox.DataBindings
+      nameBinding.DataSourceUpdateMode = System.Windows.Forms.DataSourceUpdateMode.Never
+    Next
     ' If no item's Tag equals DataType, nothing is selected and ValidateAll reports the missing
     ' type.
     For Each item As ComboItem In PropertyTypeComboBox.Items
@@ -178,6 +182,9 @@ Public Class AddPropertyForm
     If Not ValidateAll() Then
       Exit Sub
     End If
+    For Each nameBinding As System.Windows.Forms.Binding In PropertyNameTextBox.DataBindings
+      nameBinding.WriteValue()
+    Next
     ' Set only on OK; Cancel leaves IsChanged untouched.
     [Property].IsChanged = True
     Me.DialogResult = Windows.Forms.DialogResult.OK
