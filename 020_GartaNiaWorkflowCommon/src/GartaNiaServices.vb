@@ -50,9 +50,10 @@ Public Class WorkflowInstanceLogWrapper
     Private Shared ReadOnly Property SerializationXmlWriterSettings As System.Xml.XmlWriterSettings
         Get
             If _SerializationXmlWriterSettings Is Nothing Then
-                _SerializationXmlWriterSettings = New System.Xml.XmlWriterSettings
-                _SerializationXmlWriterSettings.NewLineHandling = System.Xml.NewLineHandling.None
-                _SerializationXmlWriterSettings.CheckCharacters = False
+                Dim settings As New System.Xml.XmlWriterSettings
+                settings.NewLineHandling = System.Xml.NewLineHandling.None
+                settings.CheckCharacters = False
+                _SerializationXmlWriterSettings = settings
             End If
             Return _SerializationXmlWriterSettings
         End Get
@@ -186,9 +187,10 @@ Public Class WorkflowInstanceWrapper
     Private Shared ReadOnly Property SerializationXmlWriterSettings As System.Xml.XmlWriterSettings
         Get
             If _SerializationXmlWriterSettings Is Nothing Then
-                _SerializationXmlWriterSettings = New System.Xml.XmlWriterSettings
-                _SerializationXmlWriterSettings.NewLineHandling = System.Xml.NewLineHandling.None
-                _SerializationXmlWriterSettings.CheckCharacters = False
+                Dim settings As New System.Xml.XmlWriterSettings
+                settings.NewLineHandling = System.Xml.NewLineHandling.None
+                settings.CheckCharacters = False
+                _SerializationXmlWriterSettings = settings
             End If
             Return _SerializationXmlWriterSettings
         End Get
@@ -281,9 +283,10 @@ Public Class WorkflowTrackingItemWrapper
     Private Shared ReadOnly Property SerializationXmlWriterSettings As System.Xml.XmlWriterSettings
         Get
             If _SerializationXmlWriterSettings Is Nothing Then
-                _SerializationXmlWriterSettings = New System.Xml.XmlWriterSettings
-                _SerializationXmlWriterSettings.NewLineHandling = System.Xml.NewLineHandling.None
-                _SerializationXmlWriterSettings.CheckCharacters = False
+                Dim settings As New System.Xml.XmlWriterSettings
+                settings.NewLineHandling = System.Xml.NewLineHandling.None
+                settings.CheckCharacters = False
+                _SerializationXmlWriterSettings = settings
             End If
             Return _SerializationXmlWriterSettings
         End Get
