@@ -95,7 +95,7 @@ Public Class SequentialWorkflowActivity
                             _GartaNiaFields.Add(New GartaNiaField(inputField.FieldName.ToLower(), GetType(System.DateTime).ToString(), DateTime.FromOADate(CDbl(inputField.FieldValueString)), inputField.AddParentPrefix, inputField.IsBuiltInField))
                         End If
                     Catch ex As Exception
-
+                        GartaNia.Functions.EventViewerLog.WriteLog(Me.GetType().FullName + " could not load field " + inputField.FieldName + ": " + ex.Message, EventLogEntryType.Error, 0, 0S)
                     End Try
                 End If
             Next
