@@ -132,6 +132,7 @@ Public Class SharedGartaNiaWebService
             wrapper = ResultDataWrapper.Deserialize(serverResult)
             serverResult = wrapper.ResultString
         Catch ex As Exception
+            WriteLog(ex, EventLogEntryType.Error)
             Return False
         End Try
         ' This check sits outside the Try. A server-reported failure therefore throws to the
@@ -251,7 +252,7 @@ Public Class SharedGartaNiaWebService
     Public Shared Function LoadRunningNewInstance() As List(Of WorkflowInstanceWrapper)
         Dim instancesList As New List(Of WorkflowInstanceWrapper)
 
-        Dim result As String = WebService.GetRunningInstances
+        Dim result As String
 
         If String.IsNullOrEmpty(CustomWebServiceUrl) Then
             result = WebService.GetRunningInstances
