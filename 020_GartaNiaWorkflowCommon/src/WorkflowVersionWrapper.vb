@@ -22,14 +22,16 @@ Public Class WorkflowVersionWrapper
             ' Concurrent first calls may each build an instance. They hold the same values, so
             ' either one may be kept.
             If _SerializationXmlWriterSettings Is Nothing = True Then
-                _SerializationXmlWriterSettings = New XmlWriterSettings
-                With _SerializationXmlWriterSettings
+                Dim settings As New XmlWriterSettings
+                With settings
                     ' Line breaks inside values are written unchanged, so they survive a round
                     ' trip.
                     .NewLineHandling = NewLineHandling.None
                     ' Characters that are invalid in XML are written instead of throwing.
                     .CheckCharacters = False
                 End With
+                System.Threading.Thread.MemoryBarrier()
+                _SerializationXmlWriterSettings = settings
             End If
             Return _SerializationXmlWriterSettings
         End Get
