@@ -7,6 +7,7 @@ Public Class InstallForm
     Private _CurrentProgressBarValue As Integer
     Private _DelegateParams() As Object
     Private _ProgressBarValueAndLabelText As SetProgressBarValueAndLabelText
+    Private _UpdateValidated As Boolean
 
 
     Public Property TargetDir() As String
@@ -51,9 +52,9 @@ Public Class InstallForm
 
     Public ReadOnly Property OutlookApplication() As ApplicationInfo
         Get
-            ' First throws InvalidOperationException when no entry matches. "addin" without a
+            ' FirstOrDefault returns Nothing when no entry matches. "addin" without a
             ' hyphen is not matched here, though IsAddInInstalled accepts it.
-            Return ApplicationList.First(Function(app) (app.DisplayName.ToLower().Contains("gartania") And app.DisplayName.ToLower().Contains("outlook")) _
+            Return ApplicationList.FirstOrDefault(Function(app) (app.DisplayName.ToLower().Contains("gartania") And app.DisplayName.ToLower().Contains("outlook")) _
                                         Or (app.DisplayName.ToLower().Contains("gartania") And app.DisplayName.ToLower().Contains("add-in")))
         End Get
     End Property
@@ -98,6 +99,8 @@ Public Class InstallForm
 
     Private Sub UpdateButton_Click(sender As Object, e As EventArgs) Handles UpdateButton.Click
         InitApplicatioInfo()
+        If Not InstallationValidated() Then Return
+        _UpdateValidated = True
         If IsAddInInstalled() AndAlso OutlookApplication IsNot Nothing Then
             If GetOutlookVersion() = OutlookVersion.Old Then
                 Process.Start("msiexec", "/x {68CFC44B-4340-497A-B42C-5F5869CA3A54} /qb").WaitForExit()
@@ -116,7 +119,7 @@ Public Class InstallForm
         ' Runs before validation, so the old add-in is removed even if the user then rejects the
         ' target path.
         UninstallOldAddIn()
-        If InstallationValidated() Then
+        If _UpdateValidated OrElse InstallationValidated() Then
             Try
                 InstallButton.Enabled = False
                 UpdateButton.Enabled = False
@@ -145,6 +148,9 @@ Public Class InstallForm
         ' TARGETDIR is quoted so a path with spaces stays one argument.
         Dim p = Process.Start(gartaniaPath, "/C MSIUSEREALADMINDETECTION=1 TARGETDIR=""" & InstallPath & """ /qb")
         p.WaitForExit()
+        If p.ExitCode <> 0 AndAlso p.ExitCode <> 3010 AndAlso p.ExitCode <> 1641 Then
+            Throw New Exception("GartaNia installation did not complete (exit code " & p.ExitCode & ").")
+        End If
     End Sub
 
     Private Sub UninstallOldAddIn()
@@ -168,7 +174,7 @@ Public Class InstallForm
 
     Private Function GetOutlookVersion() As OutlookVersion
         ' Returns Old for every other case, including an empty list.
-        If ApplicationList.Any(Function(app) app.UninstallString.Contains("795BC5AB-FC50-4A7C-887A-13777AFC3D32")) Then
+        If ApplicationList.Any(Function(app) app.UninstallString IsNot Nothing AndAlso app.UninstallString.Contains("795BC5AB-FC50-4A7C-887A-13777AFC3D32")) Then
             Return OutlookVersion.[New]
         Else
             Return OutlookVersion.Old
@@ -212,19 +218,20 @@ Public Class InstallForm
                 ' A subkey that cannot be read is skipped without stopping the scan.
                 Try
                     Using sk As RegistryKey = rk.OpenSubKey(subkey_name)
-                        Dim iis_key As RegistryKey = sk.OpenSubKey("InstallProperties")
-                        If Not iis_key Is Nothing Then
-                            Dim displayName As String = iis_key.GetValue("DisplayName")
-                            ' empty check 
-                            If Not String.IsNullOrEmpty(displayName) Then
-                                ' confirm 
-                                If displayName.ToLower().Contains("gartania") Then
-                                    Dim displayVersion As String = sk.OpenSubKey("InstallProperties").GetValue("DisplayVersion")
-                                    Dim uninstallString As String = sk.OpenSubKey("InstallProperties").GetValue("UninstallString")
-                                    ApplicationList.Add(New ApplicationInfo() With {.DisplayName = displayName, .DisplayVersion = displayVersion, .UninstallString = uninstallString})
+                        Using iis_key As RegistryKey = sk.OpenSubKey("InstallProperties")
+                            If Not iis_key Is Nothing Then
+                                Dim displayName As String = iis_key.GetValue("DisplayName")
+                                ' empty check 
+                                If Not String.IsNullOrEmpty(displayName) Then
+                                    ' confirm 
+                                    If displayName.ToLower().Contains("gartania") Then
+                                        Dim displayVersion As String = iis_key.GetValue("DisplayVersion")
+                                        Dim uninstallString As String = iis_key.GetValue("UninstallString")
+                                        ApplicationList.Add(New ApplicationInfo() With {.DisplayName = displayName, .DisplayVersion = displayVersion, .UninstallString = uninstallString})
+                                    End If
                                 End If
                             End If
-                        End If
+                        End Using
                     End Using
                 Catch
                 End Try
