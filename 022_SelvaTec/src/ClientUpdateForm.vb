@@ -27,6 +27,7 @@ Public Class ClientUpdateForm
     Private Property ProgressBarMaximum As SetProgressBarMaximum
     Private Property ProgressBarValueAndLabelText As SetProgressBarValueAndLabelText
     Private Property CurrentProgressBarValue As Integer
+    Private Property UpdateSucceeded As Boolean
 
     Private Sub SetMaximum(maximum As Integer)
         CUProgressBar.Maximum = maximum
@@ -138,16 +139,6 @@ Public Class ClientUpdateForm
             FinishMessage = MESSAGE_EN
         End Try
 
-        Me.RemoveFile(iniFileName)
-
-        Dim ComponentsPropertyGridPath As String
-        ComponentsPropertyGridPath = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(Application.ExecutablePath), "PropertyGridEx.dll")
-        RemoveFile(ComponentsPropertyGridPath)
-
-        Dim ComponentsTreeViewFramePath As String
-        ComponentsTreeViewFramePath = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(Application.ExecutablePath), "PureComponents.TreeViewV2006.dll")
-        RemoveFile(ComponentsTreeViewFramePath)
-
         Dim postrunFileName As String
         postrunFileName = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(Application.ExecutablePath), "postrun.bat")
         RemoveFile(postrunFileName)
@@ -159,6 +150,19 @@ Public Class ClientUpdateForm
         ProgressBarMaximum = New SetProgressBarMaximum(AddressOf SetMaximum)
         ProgressBarValueAndLabelText = New SetProgressBarValueAndLabelText(AddressOf SetValueAndText)
 
+    End Sub
+
+    Private Sub RemoveClientFiles()
+        Dim iniFileName As String = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(Application.ExecutablePath), "gartania.exe.config")
+        Me.RemoveFile(iniFileName)
+
+        Dim ComponentsPropertyGridPath As String
+        ComponentsPropertyGridPath = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(Application.ExecutablePath), "PropertyGridEx.dll")
+        RemoveFile(ComponentsPropertyGridPath)
+
+        Dim ComponentsTreeViewFramePath As String
+        ComponentsTreeViewFramePath = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(Application.ExecutablePath), "PureComponents.TreeViewV2006.dll")
+        RemoveFile(ComponentsTreeViewFramePath)
     End Sub
 
     Private Sub RemoveFile(fileName As String)
@@ -256,6 +260,7 @@ Public Class ClientUpdateForm
             End If
 
 
+            Dim tempFolderInfo As System.IO.DirectoryInfo = Nothing
             Try
 
                 If SetupExist(SourceFolder.FullName) Then
@@ -266,7 +271,7 @@ Public Class ClientUpdateForm
 
                     Dim tempFolder As String = System.IO.Path.Combine(System.IO.Path.GetDirectoryName(Application.ExecutablePath), "Temp_" & Guid.NewGuid().ToString())
                     Directory.CreateDirectory(tempFolder)
-                    Dim tempFolderInfo As System.IO.DirectoryInfo = New System.IO.DirectoryInfo(tempFolder)
+                    tempFolderInfo = New System.IO.DirectoryInfo(tempFolder)
 
                     ChangeValueAndText("Check if GartaNia.exe exists in the Source folder")
 
@@ -296,6 +301,8 @@ Public Class ClientUpdateForm
                             Exit Sub
                         End Try
                     Next
+
+                    RemoveClientFiles()
 
                     For Each fi As FileInfo In DestinationFolder.GetFiles()
                         If IsProhibitedToDeleteFile(fi.Name) Then
@@ -337,6 +344,8 @@ Public Class ClientUpdateForm
                         End Try
                     Next
 
+                    UpdateSucceeded = True
+
                     Try
                         ChangeValueAndText(String.Format("Removing folder {0}", tempFolderInfo.FullName))
 
@@ -351,6 +360,13 @@ Public Class ClientUpdateForm
             Catch ex As Exception
                 MessageBox.Show("Exception in 'CopyGartaNia':" + vbCrLf + ex.Message, "GartaNia Updater", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Exit Sub
+            Finally
+                Try
+                    If tempFolderInfo IsNot Nothing AndAlso Directory.Exists(tempFolderInfo.FullName) Then
+                        tempFolderInfo.Delete(True)
+                    End If
+                Catch
+                End Try
             End Try
 
         Catch ex As Exception
@@ -367,6 +383,8 @@ Public Class ClientUpdateForm
 
         Dim iniFileName As String = System.IO.Path.Combine(sourceFolder, "Install.ini")
         If File.Exists(iniFileName) Then
+
+            RemoveClientFiles()
 
             Dim cmdFileName As String = My.Computer.FileSystem.ReadAllText(iniFileName)
 
@@ -394,6 +412,7 @@ Public Class ClientUpdateForm
                 p.WaitForExit()
             End If
             InstallGartaNia()
+            UpdateSucceeded = True
             Exit Sub
         End If
 
@@ -414,6 +433,9 @@ Public Class ClientUpdateForm
 
         Dim p As Process = Process.Start(GartaNiaInstallationPath, "/C MSIUSEREALADMINDETECTION=1 TARGETDIR=""" + DestinationFolder.FullName + """ /qb")
         p.WaitForExit()
+        If p.ExitCode <> 0 AndAlso p.ExitCode <> 3010 AndAlso p.ExitCode <> 1641 Then
+            Throw New Exception("GartaNia installation did not complete (exit code " & p.ExitCode & ").")
+        End If
 
 
     End Sub
@@ -459,7 +481,7 @@ Public Class ClientUpdateForm
 
     Private Function GetOutlookVersion() As OutlookVersion
 
-        Dim newOutlokkVersion = ApplicationList.Any(Function(app As ApplicationInfo) app.UninstallString.Contains("795BC5AB-FC50-4A7C-887A-13777AFC3D32"))
+        Dim newOutlokkVersion = ApplicationList.Any(Function(app As ApplicationInfo) app.UninstallString IsNot Nothing AndAlso app.UninstallString.Contains("795BC5AB-FC50-4A7C-887A-13777AFC3D32"))
 
         If newOutlokkVersion Then
             Return OutlookVersion.New
@@ -477,23 +499,24 @@ Public Class ClientUpdateForm
                 Try
 
                     Using productKey As Microsoft.Win32.RegistryKey = registry.OpenSubKey(subKeyName)
-                        Dim installPropertiesKey As RegistryKey = productKey.OpenSubKey("InstallProperties")
+                        Using installPropertiesKey As RegistryKey = productKey.OpenSubKey("InstallProperties")
 
-                        If Not installPropertiesKey Is Nothing Then
-                            Dim displayName As String = CStr(installPropertiesKey.GetValue("DisplayName"))
+                            If Not installPropertiesKey Is Nothing Then
+                                Dim displayName As String = CStr(installPropertiesKey.GetValue("DisplayName"))
 
-                            If Not String.IsNullOrEmpty(displayName) Then
+                                If Not String.IsNullOrEmpty(displayName) Then
 
-                                If displayName.ToLower().Contains("gartania") Then
-                                    Dim displayVersion As String = CStr(productKey.OpenSubKey("InstallProperties").GetValue("DisplayVersion"))
-                                    Dim uninstallString As String = CStr(productKey.OpenSubKey("InstallProperties").GetValue("UninstallString"))
+                                    If displayName.ToLower().Contains("gartania") Then
+                                        Dim displayVersion As String = CStr(installPropertiesKey.GetValue("DisplayVersion"))
+                                        Dim uninstallString As String = CStr(installPropertiesKey.GetValue("UninstallString"))
 
-                                    Me.ApplicationList.Add(New ApplicationInfo() With {.DisplayName = displayName, .DisplayVersion = displayVersion, .UninstallString = uninstallString})
+                                        Me.ApplicationList.Add(New ApplicationInfo() With {.DisplayName = displayName, .DisplayVersion = displayVersion, .UninstallString = uninstallString})
+
+                                    End If
 
                                 End If
-
                             End If
-                        End If
+                        End Using
                     End Using
 
                 Catch
@@ -555,7 +578,9 @@ Public Class ClientUpdateForm
     End Function
 
     Private Sub ClientUpdateBackgroundWorker_RunWorkerCompleted(ByVal sender As Object, ByVal e As RunWorkerCompletedEventArgs) Handles CUBackgroundWorker.RunWorkerCompleted
-        MsgBox(FinishMessage, MsgBoxStyle.OkOnly)
+        If UpdateSucceeded Then
+            MsgBox(FinishMessage, MsgBoxStyle.OkOnly)
+        End If
         Me.Close()
     End Sub
 
