@@ -319,7 +319,7 @@ Public Class Convertor
 
         Dim count As Integer = 0
         'Process Span Text
-        Do While Not String.IsNullOrEmpty(sHTML) And count < 700
+        Do While Not String.IsNullOrEmpty(sHTML)
             count += 1
             oldSHTML = sHTML
             ' Only the tag is removed. Any text in front of it stays and is read as the start of
@@ -354,7 +354,7 @@ Public Class Convertor
                 sSpanText = GetSpanText(sHTML, simpleTextMode)
                 Do While Not String.IsNullOrEmpty(sSpanText)
 
-                    sFont = sFont & GetFirstText(sSpanText, simpleTextMode)
+                    sFont = sFont & GetFirstText(sSpanText, simpleTextMode).Replace("\", "\\").Replace("{", "\{").Replace("}", "\}")
                     sTag = GetFirstTag(sSpanText)
 
                     'Only check the BIUS and <br> tags we don't need anything else:
@@ -389,10 +389,6 @@ Public Class Convertor
                 End If
             End If
         Loop
-
-        If (count = 700) Then
-            Return String.Empty
-        End If
 
         'Create RTF Head
         tempSTR = CreateRtfHead(lstFont, lstColor)
@@ -667,11 +663,6 @@ Public Class Convertor
 
         If index >= 0 Then
             sText = sHTML.Substring(0, index)
-            If Not simpleTextMode Then
-                sText = HttpUtility.HtmlDecode(sText)
-            Else
-                sText = SimpleHtmlDecode(sText)
-            End If
             sHTML = sHTML.Remove(0, index)
         End If
 
