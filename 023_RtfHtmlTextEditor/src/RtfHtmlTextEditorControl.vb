@@ -155,9 +155,8 @@ Public Class RtfHtmlTextEditorControl
 
 
 	''' <summary>
-	''' Assigning TextBoxContextMenu below also sets UseOwnContextMenu to False. A new control
-	''' therefore uses that empty ContextMenuStrip instead of the DotNetBar popup until a caller
-	''' sets UseOwnContextMenu back to True.
+	''' Assigning TextBoxContextMenu below also sets UseOwnContextMenu to False, so it is set back
+	''' to True afterwards and a new control uses the DotNetBar popup.
 	''' </summary>
 	Public Sub New()
 		' Acest apel este cerut de Windows Form Designer.
@@ -168,6 +167,7 @@ Public Class RtfHtmlTextEditorControl
 
 		'avoid VS danger
 		TextBoxContextMenu = New ContextMenuStrip
+		UseOwnContextMenu = True
 	End Sub
 
 	Private Sub Control_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -677,11 +677,11 @@ Public Class RtfHtmlTextEditorControl
 	''' <summary>
 	''' Clipboard and undo keys go through the toolbar handlers, so they respect EnableEvents and
 	''' refresh the button state. Returning True keeps the key from also reaching the RichTextBox.
-	''' With AllowShortCuts off, every command key is reported as handled.
+	''' With AllowShortCuts off, every Ctrl key combination is reported as handled.
 	''' </summary>
 	Protected Overrides Function ProcessCmdKey(ByRef msg As Message, _
 	 ByVal keyData As Keys) As Boolean
-		If Not AllowShortCuts Then Return True
+		If Not AllowShortCuts AndAlso (keyData And Keys.Control) = Keys.Control Then Return True
 		Dim e As New KeyEventArgs(keyData)
 		If (e.KeyCode = Keys.V) AndAlso (e.Control = True) Then
 			buttonPaste_Click(Nothing, Nothing)
@@ -739,16 +739,14 @@ Public Class RtfHtmlTextEditorControl
 	End Sub
 
 	''' <summary>
-	''' Selects the one character after the caret and writes it back followed by the text, so the
-	''' text lands after that character and any wider selection shrinks to it. Example: with the
-	''' caret at 3 in "abcdef", inserting "XY" gives "abcdXYef" and sets the caret to 3+2+1 = 6,
-	''' after "XY".
+	''' Replaces the current selection with the text, inserting it at the caret when nothing is
+	''' selected. Example: with the caret at 3 in "abcdef", inserting "XY" gives "abcXYdef" and
+	''' sets the caret to 3+2 = 5, after "XY".
 	''' </summary>
 	Public Sub InsertText(ByVal textToInsert As String)
 		Dim SelStartTmp As Integer = rtfText.SelectionStart
-		rtfText.SelectionLength = 1
-		rtfText.SelectedText = rtfText.SelectedText & textToInsert
-		rtfText.SelectionStart = SelStartTmp + textToInsert.Length + 1
+		rtfText.SelectedText = textToInsert
+		rtfText.SelectionStart = SelStartTmp + textToInsert.Length
 	End Sub
 
 
