@@ -135,16 +135,13 @@ Public Class File
 	End Sub
 
 	Public Shared Sub RevokePermissions(ByVal filePath As String, ByVal revokeFromAccount As String, ByVal rights As FileSystemRights, ByVal accessControlType As AccessControlType)
-		Try
-			Dim fileInfo As New FileInfo(filePath)
-			Dim fileSecurity As New FileSecurity()
-			Dim oIdentity As IdentityReference
-			oIdentity = New NTAccount(revokeFromAccount).Translate(GetType(SecurityIdentifier))
-			fileSecurity = fileInfo.GetAccessControl()
-			fileSecurity.RemoveAccessRule(New FileSystemAccessRule(oIdentity, rights, accessControlType))
-			fileInfo.SetAccessControl(fileSecurity)
-		Catch ex As Exception
-		End Try
+		Dim fileInfo As New FileInfo(filePath)
+		Dim fileSecurity As New FileSecurity()
+		Dim oIdentity As IdentityReference
+		oIdentity = New NTAccount(revokeFromAccount).Translate(GetType(SecurityIdentifier))
+		fileSecurity = fileInfo.GetAccessControl()
+		fileSecurity.RemoveAccessRule(New FileSystemAccessRule(oIdentity, rights, accessControlType))
+		fileInfo.SetAccessControl(fileSecurity)
 	End Sub
 
 #End Region
@@ -183,9 +180,10 @@ Public Class File
 		End If
 
 		Try
-			Dim fs As New FileStream(pathTosave, FileMode.Create)
-			fs.Write(byteData, 0, byteData.Length)
-			fs.Close()
+			Using fs As New FileStream(pathTosave, FileMode.Create)
+				fs.Write(byteData, 0, byteData.Length)
+				fs.Close()
+			End Using
 
 			If [readOnly] Then
 				Dim fInfo As New FileInfo(pathTosave)
@@ -212,40 +210,41 @@ Public Class File
 
 	Public Shared Function GetFileContentAsBase64StringV2(fileName As String) As String
 
-		Dim inStream As New FileStream(fileName, FileMode.Open, FileAccess.Read)
-		Dim outStream As New MemoryStream()
-		Dim tbase64 As ToBase64Transform = New ToBase64Transform()
-		Dim outBuffer = New [Byte](tbase64.OutputBlockSize - 1) {}
-		Dim inBuffer = New [Byte](CInt(inStream.Length - 1)) {}
-		Dim ilen As Integer
+		Using inStream As New FileStream(fileName, FileMode.Open, FileAccess.Read)
+			Dim outStream As New MemoryStream()
+			Dim tbase64 As ToBase64Transform = New ToBase64Transform()
+			Dim outBuffer = New [Byte](tbase64.OutputBlockSize - 1) {}
+			Dim inBuffer = New [Byte](CInt(inStream.Length - 1)) {}
+			Dim ilen As Integer
 
-		inStream.Read(inBuffer, 0, inBuffer.Length)
+			inStream.Read(inBuffer, 0, inBuffer.Length)
 
-		If Not tbase64.CanTransformMultipleBlocks Then
-			Dim inOffset As Integer = 0
-			Dim inCount = tbase64.InputBlockSize
+			If Not tbase64.CanTransformMultipleBlocks Then
+				Dim inOffset As Integer = 0
+				Dim inCount = tbase64.InputBlockSize
 
-			Do While inBuffer.Length - inOffset > inCount
-				tbase64.TransformBlock(inBuffer, inOffset, inBuffer.Length - inOffset, outBuffer, 0)
-				inOffset += tbase64.InputBlockSize
-				outStream.Write(outBuffer, 0, tbase64.OutputBlockSize)
-			Loop
+				Do While inBuffer.Length - inOffset > inCount
+					tbase64.TransformBlock(inBuffer, inOffset, inBuffer.Length - inOffset, outBuffer, 0)
+					inOffset += tbase64.InputBlockSize
+					outStream.Write(outBuffer, 0, tbase64.OutputBlockSize)
+				Loop
 
-			outBuffer = tbase64.TransformFinalBlock(inBuffer, inOffset, inBuffer.Length - inOffset)
-			outStream.Write(outBuffer, 0, outBuffer.Length)
-		End If
+				outBuffer = tbase64.TransformFinalBlock(inBuffer, inOffset, inBuffer.Length - inOffset)
+				outStream.Write(outBuffer, 0, outBuffer.Length)
+			End If
 
-		tbase64.Clear()
-		inStream.Close()
+			tbase64.Clear()
+			inStream.Close()
 
-		outStream.Position = 0
-		Dim reader = New StreamReader(outStream)
-		Dim resultString As String = reader.ReadToEnd()
+			outStream.Position = 0
+			Dim reader = New StreamReader(outStream)
+			Dim resultString As String = reader.ReadToEnd()
 
-		reader.Close()
-		outStream.Close()
+			reader.Close()
+			outStream.Close()
 
-		Return resultString
+			Return resultString
+		End Using
 
 	End Function
 
@@ -654,7 +653,7 @@ Public Class File
 	''' <param name="folderName"></param>
 	''' <param name="exclusionFilesPathes">If some file in this array - don't delete.</param>
 	''' <param name="errorMessage">Error messages.</param>
-	Public Shared Sub DeleteFilesInFolder(ByVal folderName As String, Optional ByVal exclusionFilesPathes() As String = Nothing, Optional ByVal errorMessage As String = "")
+	Public Shared Sub DeleteFilesInFolder(ByVal folderName As String, Optional ByVal exclusionFilesPathes() As String = Nothing, Optional ByRef errorMessage As String = "")
 		errorMessage = String.Empty
 
 		If String.IsNullOrEmpty(folderName) = True Then
@@ -683,7 +682,9 @@ Public Class File
 		Next
 
 		For Each dirs As DirectoryInfo In dir.GetDirectories()
-			DeleteFilesInFolder(dirs.FullName, exclusionFilesPathes, "")
+			Dim subFolderErrorMessage As String = String.Empty
+			DeleteFilesInFolder(dirs.FullName, exclusionFilesPathes, subFolderErrorMessage)
+			errorMessage &= subFolderErrorMessage
 		Next
 
 	End Sub
@@ -769,7 +770,9 @@ Public Class File
 		Next
 
 		For Each directoryInfo In dir.GetDirectories()
-			CopyDirectory(directoryInfo.FullName, Path.Combine(newDir.FullName, directoryInfo.Name), overwrite)
+			If Not CopyDirectory(directoryInfo.FullName, Path.Combine(newDir.FullName, directoryInfo.Name), overwrite) Then
+				result = False
+			End If
 		Next
 
 		Return result
@@ -796,8 +799,8 @@ Public Class File
 			' Determine if the same file was referenced two times.
 			If FileExists(file1) AndAlso FileExists(file2) Then
 				' Check the file sizes.
-				Using fs1 As FileStream = New FileStream(file1, FileMode.Open)
-					Using fs2 As FileStream = New FileStream(file2, FileMode.Open)
+				Using fs1 As FileStream = New FileStream(file1, FileMode.Open, FileAccess.Read, FileShare.Read)
+					Using fs2 As FileStream = New FileStream(file2, FileMode.Open, FileAccess.Read, FileShare.Read)
 						If fs1.Length <> fs2.Length Then
 							' Return false to indicate files are different
 							Return False
@@ -1191,84 +1194,80 @@ Public Class File
 	''' <remarks>If new version of config file was modified, the recent changes must be reproduced in a newly created file.</remarks>
 	Public Shared Sub MergeConfigFiles(ByVal mainFile As String, ByVal sourceFile As String, ByVal destinationFile As String)
 
-		Try
-			'U can't open file that is already opened 
-			'so first you have to delete file in case of error
-			If FileExists(destinationFile) Then
-				DeleteFile(destinationFile, "")
-			End If
+		'U can't open file that is already opened 
+		'so first you have to delete file in case of error
+		If FileExists(destinationFile) Then
+			DeleteFile(destinationFile, "")
+		End If
 
-			'already checked in upper function but better make a check for deleting
-			If Not FileExists(sourceFile) Then
-				Return
-			ElseIf Not FileExists(mainFile) Then
-				' There are no settings to merge. Copy source file to destination and exit
-				CopyFile(sourceFile, destinationFile, True)
-				Return
-			End If
+		'already checked in upper function but better make a check for deleting
+		If Not FileExists(sourceFile) Then
+			Return
+		ElseIf Not FileExists(mainFile) Then
+			' There are no settings to merge. Copy source file to destination and exit
+			CopyFile(sourceFile, destinationFile, True)
+			Return
+		End If
 
-			'create new config file from main config
-			CopyFile(mainFile, destinationFile, True)
+		'create new config file from main config
+		CopyFile(mainFile, destinationFile, True)
 
-			Dim xmlDestinationFile As New XmlDocument()
-			xmlDestinationFile.Load(destinationFile)
+		Dim xmlDestinationFile As New XmlDocument()
+		xmlDestinationFile.Load(destinationFile)
 
-			Dim xmlFileSource As New XmlDocument()
-			xmlFileSource.Load(sourceFile)
+		Dim xmlFileSource As New XmlDocument()
+		xmlFileSource.Load(sourceFile)
 
-			Dim trgElementName As String = "setting"
-			Dim trgNodes As XmlNodeList = xmlDestinationFile.GetElementsByTagName(trgElementName)
-			Dim trgRootNode As XmlNode = DirectCast(trgNodes(0).ParentNode, XmlNode)
+		Dim trgElementName As String = "setting"
+		Dim trgNodes As XmlNodeList = xmlDestinationFile.GetElementsByTagName(trgElementName)
+		Dim trgRootNode As XmlNode = DirectCast(trgNodes(0).ParentNode, XmlNode)
 
-			Dim sourceNodes As XmlNodeList = xmlFileSource.GetElementsByTagName(trgElementName)
+		Dim sourceNodes As XmlNodeList = xmlFileSource.GetElementsByTagName(trgElementName)
 
-			If trgNodes Is Nothing OrElse trgRootNode Is Nothing OrElse sourceNodes Is Nothing Then
-				Return
-			End If
+		If trgNodes Is Nothing OrElse trgRootNode Is Nothing OrElse sourceNodes Is Nothing Then
+			Return
+		End If
 
-			For i As Integer = 0 To sourceNodes.Count - 1
-				Dim trgName As String = sourceNodes(i).Attributes("name").Value
-				Dim hasSame As Boolean = False
+		For i As Integer = 0 To sourceNodes.Count - 1
+			Dim trgName As String = sourceNodes(i).Attributes("name").Value
+			Dim hasSame As Boolean = False
 
-				'Check if trg file contains elements with same name 
-				For j As Integer = 0 To trgNodes.Count - 1
-					If trgNodes(j).Attributes("name").Value = trgName Then
-						hasSame = True
-						Exit For
-					End If
-				Next j
-
-				If Not hasSame Then
-					'Get content of such node if has else be empty
-					Dim trgValue As String = String.Empty
-					Dim trgSerialize As String = "String"
-					If sourceNodes(i).HasChildNodes Then
-						trgValue = sourceNodes(i).ChildNodes(0).InnerText
-
-						Dim trgAttr As XmlAttribute = sourceNodes(i).Attributes("serializeAs")
-						If trgAttr IsNot Nothing Then
-							trgSerialize = trgAttr.Value
-						End If
-					End If
-
-					Dim newElement As XmlElement = xmlDestinationFile.CreateElement(trgElementName)
-					newElement.SetAttribute("name", trgName)
-					newElement.SetAttribute("serializeAs", trgSerialize)
-
-					If Not newElement.HasChildNodes Then
-						Dim childElement As XmlElement = xmlDestinationFile.CreateElement("value")
-						newElement.AppendChild(childElement)
-					End If
-					newElement.ChildNodes(0).InnerText = trgValue
-
-					trgRootNode.AppendChild(newElement)
+			'Check if trg file contains elements with same name 
+			For j As Integer = 0 To trgNodes.Count - 1
+				If trgNodes(j).Attributes("name").Value = trgName Then
+					hasSame = True
+					Exit For
 				End If
-			Next i
+			Next j
 
-			xmlDestinationFile.Save(destinationFile)
-		Catch
+			If Not hasSame Then
+				'Get content of such node if has else be empty
+				Dim trgValue As String = String.Empty
+				Dim trgSerialize As String = "String"
+				If sourceNodes(i).HasChildNodes Then
+					trgValue = sourceNodes(i).ChildNodes(0).InnerText
 
-		End Try
+					Dim trgAttr As XmlAttribute = sourceNodes(i).Attributes("serializeAs")
+					If trgAttr IsNot Nothing Then
+						trgSerialize = trgAttr.Value
+					End If
+				End If
+
+				Dim newElement As XmlElement = xmlDestinationFile.CreateElement(trgElementName)
+				newElement.SetAttribute("name", trgName)
+				newElement.SetAttribute("serializeAs", trgSerialize)
+
+				If Not newElement.HasChildNodes Then
+					Dim childElement As XmlElement = xmlDestinationFile.CreateElement("value")
+					newElement.AppendChild(childElement)
+				End If
+				newElement.ChildNodes(0).InnerText = trgValue
+
+				trgRootNode.AppendChild(newElement)
+			End If
+		Next i
+
+		xmlDestinationFile.Save(destinationFile)
 	End Sub
 
 	Public Shared Function GetMD5(fileName As String) As String
