@@ -105,10 +105,10 @@ Public Class OSMRU
             Dim RecentFolderFiles As IEnumerable(Of FileInfo) = New DirectoryInfo(System.Environment.GetFolderPath(Environment.SpecialFolder.Recent)).GetFiles("*.lnk")
             Dim last5Folders As IEnumerable(Of FileInfo) =
               (From FolderInfo As FileInfo In RecentFolderFiles Order By FolderInfo.LastWriteTime Descending Select FolderInfo)
-            ' Count starts at 1, so with maxCount = 5 the loop stops after the fourth accepted
-            ' entry. With maxCount of 1 or less, it stops after the first shortcut that
-            ' reaches the check.
-            Dim Count As Integer = 1
+            ' Count holds the number of accepted entries, so with maxCount = 5 the loop stops
+            ' after the fifth accepted entry. With maxCount of 0 or less, it stops after the
+            ' first shortcut that reaches the check.
+            Dim Count As Integer = 0
             For Each i As FileInfo In last5Folders
                 Try
                     Dim recentFileName As String = ResolveShortcut(i.FullName)
