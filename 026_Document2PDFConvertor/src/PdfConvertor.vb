@@ -66,8 +66,8 @@ Public Class PdfConvertor
     End Function
 
     ''' <summary>
-    ''' Writes an image file to pdfPath as a PDF. Exceptions are caught here and not rethrown, so
-    ''' the caller gets no failure signal.
+    ''' Writes an image file to pdfPath as a PDF. Exceptions are caught here and not rethrown; a
+    ''' failure leaves no file at pdfPath, which is the caller's only failure signal.
     ''' </summary>
     Public Shared Sub InsertImageIntoPdf(ByVal fileName As String, ByRef pdfPath As String)
         If Not PdfLicenseLicenseSet Then
@@ -96,6 +96,7 @@ Public Class PdfConvertor
                     multiPageImage.SelectActiveFrame(FrameDimension.Page, index)
                     Using singlePageImageStream = New MemoryStream
                         multiPageImage.Save(singlePageImageStream, ImageFormat.Tiff)
+                        singlePageImageStream.Position = 0
                         AddImagePageToPdf(doc, singlePageImageStream)
                     End Using
                 Next
@@ -117,6 +118,11 @@ Public Class PdfConvertor
             fs.Dispose()
 
         Catch ex As Exception
+            If multiPageImage IsNot Nothing Then
+                multiPageImage.Dispose()
+            End If
+            doc.Dispose()
+            Functions.File.DeleteFile(pdfPath)
             If ms IsNot Nothing Then
                 ms.Close()
                 ms.Dispose()
@@ -218,12 +224,13 @@ Public Class PdfConvertor
 
         Dim fs As FileStream = Nothing
         Dim ms As MemoryStream = Nothing
+        Dim currentPageImageBitmap As Bitmap = Nothing
         Try
             fs = New FileStream(fileName, FileMode.Open, FileAccess.Read)
             Dim data(fs.Length) As Byte
             fs.Read(data, 0, fs.Length)
             ms = New MemoryStream(data)
-            Dim currentPageImageBitmap = New Bitmap(ms)
+            currentPageImageBitmap = New Bitmap(ms)
 
 
             Dim imageWidth As Double = currentPageImageBitmap.Width
@@ -256,6 +263,7 @@ Public Class PdfConvertor
             Dim y As Integer = pdfPage.PageInfo.Height - imageHeight ' top
             Dim width As Integer = imageWidth
             Dim height As Integer = pdfPage.PageInfo.Height
+            fs.Position = 0
             pdfPage.Resources.Images.Add(fs, jpgQuality)
             pdfPage.Contents.Add(New Aspose.Pdf.Operators.GSave())
 
@@ -268,6 +276,9 @@ Public Class PdfConvertor
             ' restore previous graphics state
             pdfPage.Contents.Add(New Aspose.Pdf.Operators.GRestore())
         Finally
+            If currentPageImageBitmap IsNot Nothing Then
+                currentPageImageBitmap.Dispose()
+            End If
             If ms IsNot Nothing Then
                 ms.Close()
                 ms.Dispose()
@@ -297,8 +308,8 @@ Public Class PdfConvertor
 
     ''' <summary>
     ''' Converts fileName to a PDF at pdfPath, choosing the converter by extension. Returns pdfPath
-    ''' on success. Returns String.Empty for empty arguments, an unsupported extension, or an
-    ''' IOException.
+    ''' on success. Returns String.Empty for empty arguments, an unsupported extension, an image
+    ''' that produced no PDF, or an IOException.
     ''' </summary>
     Public Shared Function GetPdfDocument(ByVal fileName As String, ByVal pdfPath As String, ByVal writeHeader As Boolean) As String
 
@@ -473,6 +484,7 @@ Public Class PdfConvertor
                 Case ".bmp", ".jpg", ".jpeg", ".png", ".tif", ".tiff", ".gif"
 
                     InsertImageIntoPdf(fileName, pdfPath)
+                    If Not Functions.File.FileExists(pdfPath) Then Return String.Empty
                     Return pdfPath
 
                 Case ".dwg"
@@ -499,10 +511,10 @@ Public Class PdfConvertor
 
             End Select
         Catch ex As Exception
-            ' A file found at pdfPath after a failure, including one written before the exception,
-            ' is returned as success. Otherwise an IOException maps to String.Empty and every
-            ' other exception is rethrown.
-            If Functions.File.FileExists(pdfPath) Then Return pdfPath
+            ' A file found at pdfPath after a failure was written before the exception and is
+            ' removed; a failed removal is ignored. Then an IOException maps to String.Empty and
+            ' every other exception is rethrown.
+            Functions.File.DeleteFile(pdfPath)
             If TypeOf ex Is System.IO.IOException Then
                 Return String.Empty
             Else
@@ -663,9 +675,10 @@ Public Class PdfConvertor
 
         Try
             Dim ext As String = Path.GetExtension(fileName).ToLower
-            Dim reader As New BinaryReader(System.IO.File.OpenRead(fileName))
-            Dim content = reader.ReadBytes(CInt(reader.BaseStream.Length))
-            reader.Close()
+            Dim content As Byte()
+            Using reader As New BinaryReader(System.IO.File.OpenRead(fileName))
+                content = reader.ReadBytes(CInt(reader.BaseStream.Length))
+            End Using
 
 
             Using sourceStream = New MemoryStream(content)
@@ -674,7 +687,7 @@ Public Class PdfConvertor
                         Case ".docx", ".docm", ".doc", ".rtf"
                             Dim newDoc As Aspose.Words.Document = New Aspose.Words.Document(sourceStream)
                             newDoc.Save(pdfStream, Aspose.Words.SaveFormat.Pdf)
-                            Return pdfStream
+                            Return New MemoryStream(pdfStream.ToArray())
 
                         Case ".msg"
 
@@ -700,7 +713,7 @@ Public Class PdfConvertor
                             Dim newDoc As Aspose.Words.Document = New Aspose.Words.Document(ms, loadOptions)
                             Dim saveOptions As Aspose.Words.Saving.PdfSaveOptions = New Aspose.Words.Saving.PdfSaveOptions()
                             newDoc.Save(pdfStream, saveOptions)
-                            Return pdfStream
+                            Return New MemoryStream(pdfStream.ToArray())
 
                         Case ".xlsx", ".xlsm", ".xls"
                             Dim workbook As Aspose.Cells.Workbook = New Aspose.Cells.Workbook(sourceStream)
@@ -708,12 +721,12 @@ Public Class PdfConvertor
                                 workbook.Worksheets.Item(workbook.Worksheets.ActiveSheetIndex).PageSetup.PrintArea = ""
                             End If
                             workbook.Save(pdfStream, Aspose.Cells.SaveFormat.Pdf)
-                            Return pdfStream
+                            Return New MemoryStream(pdfStream.ToArray())
 
                         Case ".pptx", ".pptm", ".ppt"
                             Dim presentation As Aspose.Slides.Presentation = New Aspose.Slides.Presentation(sourceStream)
                             presentation.Save(pdfStream, Aspose.Slides.Export.SaveFormat.Pdf)
-                            Return pdfStream
+                            Return New MemoryStream(pdfStream.ToArray())
 
                         Case ".vsd"
                             If Not VsdLicenseLicenseSet Then
@@ -723,14 +736,14 @@ Public Class PdfConvertor
                             End If
                             Dim diagram As Aspose.Diagram.Diagram = New Aspose.Diagram.Diagram(sourceStream, Aspose.Diagram.LoadFileFormat.Vsd)
                             diagram.Save(pdfStream, Aspose.Diagram.SaveFileFormat.Pdf)
-                            Return pdfStream
+                            Return New MemoryStream(pdfStream.ToArray())
 
                         Case ".vsdx"
                             Dim license As Aspose.Diagram.License = New Aspose.Diagram.License()
                             license.SetLicense("Aspose.Total.lic")
                             Dim diagram As Aspose.Diagram.Diagram = New Aspose.Diagram.Diagram(sourceStream, Aspose.Diagram.LoadFileFormat.Vsdx)
                             diagram.Save(pdfStream, Aspose.Diagram.SaveFileFormat.Pdf)
-                            Return pdfStream
+                            Return New MemoryStream(pdfStream.ToArray())
 
                         Case ".mpp"
                             If Not MppLicenseLicenseSet Then
@@ -741,7 +754,7 @@ Public Class PdfConvertor
 
                             Dim project As Aspose.Tasks.Project = New Aspose.Tasks.Project(sourceStream)
                             project.Save(pdfStream, Aspose.Tasks.Saving.SaveFileFormat.PDF)
-                            Return pdfStream
+                            Return New MemoryStream(pdfStream.ToArray())
 
                         Case Else
                     End Select
