@@ -614,6 +614,13 @@ Public Class PdfOffice2007ClientConvertor
 
         Finally
 
+            If ExcelApplication IsNot Nothing Then
+                Try
+                    ExcelApplicationType.InvokeMember("Quit", Reflection.BindingFlags.InvokeMethod, Nothing, ExcelApplication, Nothing)
+                Catch
+
+                End Try
+            End If
             Thread.CurrentThread.CurrentCulture = InvariantCulture
 
 
