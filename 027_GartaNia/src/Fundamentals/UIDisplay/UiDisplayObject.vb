@@ -24,7 +24,7 @@ Namespace Fundamentals.UIDisplay
             ' When storing is requested but tInstance is Nothing, nothing is stored and the
             ' getters return the defaults for good.
             If NeedStoreInstance AndAlso tInstance IsNot Nothing Then
-                Me.InstanceOfGartaNiaObject = tInstance
+                Me.InstanceOfGartaNiaObject = TryCast(tInstance, IUiDisplay)
             ElseIf tInstance IsNot Nothing AndAlso TypeOf tInstance Is IUiDisplay Then
                 Dim uiDiplay As IUiDisplay = TryCast(tInstance, IUiDisplay)
                 If uiDiplay IsNot Nothing Then
