@@ -31,7 +31,11 @@ Public Class Parsing
         Else
             Dim l As Double
             If TryParseDouble(Value, l) Then
-                DateValue = Date.FromOADate(l)
+                Try
+                    DateValue = Date.FromOADate(l)
+                Catch ex As ArgumentException
+                    Return False
+                End Try
                 Return True
             End If
             Return False
