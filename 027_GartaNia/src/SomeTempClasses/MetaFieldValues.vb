@@ -21,13 +21,17 @@ Public Class MetaFieldValues
 
 
         ''' <summary>
-        ''' Scores 0 to 2 by how many of TableId and RecordId match. List.Sort in
+        ''' Orders by TableId, then by RecordId. List.Sort in
         ''' GetItemSelectorValue uses this.
         ''' </summary>
         Public Function CompareTo(obj As Object) As Integer Implements IComparable.CompareTo
             Dim tmp As PickerData = CType(obj, PickerData)
 
-            Return If(Me.TableId = tmp.TableId, 1, 0) + If(Me.RecordId = tmp.RecordId, 1, 0)
+            Dim byTable As Integer = Comparer(Of TableId).Default.Compare(Me.TableId, tmp.TableId)
+            If byTable <> 0 Then
+                Return byTable
+            End If
+            Return Me.RecordId.CompareTo(tmp.RecordId)
         End Function
     End Class
 
