@@ -78,15 +78,15 @@ Namespace Workflow.Activities
         End Function
 
         ''' <summary>
-        ''' Nothing becomes '' and quotes are doubled, e.g. O'Neil gives 'O''Neil'.
+        ''' Nothing becomes N'' and quotes are doubled, e.g. O'Neil gives N'O''Neil'.
         ''' </summary>
         Public Function GetSQLVariableValue() As String
-            Return "'" & If(_PropertyValue, String.Empty).Replace("'", "''") & "'"
+            Return "N'" & If(_PropertyValue, String.Empty).Replace("'", "''") & "'"
         End Function
 
 
         'DECLARE @WfCustom_<name> NVARCHAR (lengtu)
-        'SET @WfCustom_<name> = '<value>'
+        'SET @WfCustom_<name> = N'<value>'
         Public Function GetSqlVariableDeclaration() As String
             ' The length is always MAX, so a value of any length fits the variable.
             Dim sql As String = String.Format("DECLARE {0} NVARCHAR ({1})", GetSQLVariableName(), "MAX")
