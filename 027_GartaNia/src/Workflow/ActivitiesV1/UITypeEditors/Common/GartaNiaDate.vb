@@ -121,13 +121,13 @@ Namespace Workflow.ActivitiesV1.UITypeEditors.Common
                     ' July.
                     dRet = dQuarter.AddMonths(CInt(Math.Floor(monthsInQuarter * Math.Floor((Date.Today.Month - 1) / 3))))
                 Case PredeterminedDate.ThisWeek
-                    ' FirstDayOfWeek minus today's DayOfWeek, both counted from Sunday = 0. With
-                    ' Monday first and today a Thursday, 1 - 4 = -3 days, which is the Monday of
-                    ' this week.
-                    dRet = Date.Today.AddDays(Thread.CurrentThread.CurrentCulture.DateTimeFormat.FirstDayOfWeek - Date.Today.DayOfWeek)
+                    ' Days back from today to FirstDayOfWeek, both counted from Sunday = 0, kept in
+                    ' 0..6. With Monday first and today a Thursday, (4 - 1 + 7) Mod 7 = 3 days back,
+                    ' which is the Monday of this week.
+                    dRet = Date.Today.AddDays(-((Date.Today.DayOfWeek - Thread.CurrentThread.CurrentCulture.DateTimeFormat.FirstDayOfWeek + 7) Mod 7))
                 Case PredeterminedDate.ThisWorkWeek
                     ' Same start as ThisWeek plus 7 days, so the first day of the following week.
-                    dRet = Date.Today.AddDays(7 + Thread.CurrentThread.CurrentCulture.DateTimeFormat.FirstDayOfWeek - Date.Today.DayOfWeek)
+                    dRet = Date.Today.AddDays(7 - ((Date.Today.DayOfWeek - Thread.CurrentThread.CurrentCulture.DateTimeFormat.FirstDayOfWeek + 7) Mod 7))
                 Case PredeterminedDate.YearEnd
                     dRet = New Date(Date.Today.Year, 12, 31)
                 Case PredeterminedDate.QuarterEnd
@@ -139,9 +139,9 @@ Namespace Workflow.ActivitiesV1.UITypeEditors.Common
                 Case PredeterminedDate.WeekEnd
                     ' Six days after the ThisWeek start, so the last day of that week. WorkweekEnd
                     ' below adds 13, the last day of the following week.
-                    dRet = Date.Today.AddDays(6 + Thread.CurrentThread.CurrentCulture.DateTimeFormat.FirstDayOfWeek - Date.Today.DayOfWeek)
+                    dRet = Date.Today.AddDays(6 - ((Date.Today.DayOfWeek - Thread.CurrentThread.CurrentCulture.DateTimeFormat.FirstDayOfWeek + 7) Mod 7))
                 Case PredeterminedDate.WorkweekEnd
-                    dRet = Date.Today.AddDays(13 + Thread.CurrentThread.CurrentCulture.DateTimeFormat.FirstDayOfWeek - Date.Today.DayOfWeek)
+                    dRet = Date.Today.AddDays(13 - ((Date.Today.DayOfWeek - Thread.CurrentThread.CurrentCulture.DateTimeFormat.FirstDayOfWeek + 7) Mod 7))
                 Case PredeterminedDate.ExactDate
                     Dim dateString As String
                     ' Either '.' or ',' is accepted as the decimal point, because CDbl parses with
