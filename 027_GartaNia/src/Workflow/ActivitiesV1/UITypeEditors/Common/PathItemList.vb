@@ -39,7 +39,7 @@ Namespace Workflow.ActivitiesV1.UITypeEditors.Common
         End Sub
 
         Public Function Clone() As Object Implements System.ICloneable.Clone
-            Return New PathItem(Me.Name, Me.ItemType, Me.ProjectTypeId)
+            Return New PathItem(Me.Name, Me.ItemType, Me.ProjectTypeId) With {.ItemIndex = Me.ItemIndex}
         End Function
 
     End Class
