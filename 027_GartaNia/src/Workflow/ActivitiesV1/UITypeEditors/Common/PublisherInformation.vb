@@ -75,7 +75,7 @@ Namespace Workflow.ActivitiesV1.UITypeEditors.Common
         <DataMemberAttribute(), XmlAttribute("Substitutions")> _
         Public Property Substitutions() As Boolean
 
-        <DataMemberAttribute(), XmlAttribute("ErrorPublisherInformation")> _
+        <DataMemberAttribute(), XmlElement("ErrorPublisherInformation")> _
             Public Property ErrorPublisherInformation() As PublisherInformation
 
         Public Property IsPublisherValid() As Boolean
