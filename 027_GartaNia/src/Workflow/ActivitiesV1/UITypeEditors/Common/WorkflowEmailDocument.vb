@@ -66,7 +66,7 @@ Namespace Workflow.ActivitiesV1.UITypeEditors.Common
 
         ''' <summary>
         ''' Id and SendType must match, and Title and Location must match ignoring case. Image is
-        ''' not compared. A Nothing Title or Location on either side throws.
+        ''' not compared. A Nothing Title or Location on either side is treated as empty.
         ''' </summary>
         Public Overrides Function Equals(o As Object) As Boolean
             If Not TypeOf o Is WorkflowEmailDocument Then
@@ -74,7 +74,7 @@ Namespace Workflow.ActivitiesV1.UITypeEditors.Common
             End If
             Dim wed As WorkflowEmailDocument = CType(o, WorkflowEmailDocument)
 
-            If (Me.Id <> wed.Id) OrElse (Me.Title.ToLower <> wed.Title.ToLower) OrElse (Me.Location.ToLower <> wed.Location.ToLower) OrElse (Me.SendType <> wed.SendType) Then
+            If (Me.Id <> wed.Id) OrElse (If(Me.Title, "").ToLower <> If(wed.Title, "").ToLower) OrElse (If(Me.Location, "").ToLower <> If(wed.Location, "").ToLower) OrElse (Me.SendType <> wed.SendType) Then
                 Return False
             End If
 
@@ -82,14 +82,14 @@ Namespace Workflow.ActivitiesV1.UITypeEditors.Common
         End Function
 
         ''' <summary>
-        ''' A Nothing left side throws, and a Nothing right side gives False.
+        ''' Two Nothing sides give True, and a single Nothing side gives False.
         ''' </summary>
         Public Overloads Shared Operator =(item1 As WorkflowEmailDocument, item2 As WorkflowEmailDocument) As Boolean
-            Return item1.Equals(item2)
+            Return If(item1 Is Nothing, item2 Is Nothing, item1.Equals(item2))
         End Operator
 
         Public Overloads Shared Operator <>(item1 As WorkflowEmailDocument, item2 As WorkflowEmailDocument) As Boolean
-            Return Not item1.Equals(item2)
+            Return Not (item1 = item2)
         End Operator
 
 #End Region
