@@ -457,11 +457,9 @@ Partial Class DebugForm
         Me.StopRunButton.AccessibleRole = System.Windows.Forms.AccessibleRole.PushButton
         Me.StopRunButton.Location = New System.Drawing.Point(7, 6)
         Me.StopRunButton.Name = "StopRunButton"
-        Me.StopRunButton.Shortcuts.Add(DevComponents.DotNetBar.eShortcut.Del)
         Me.StopRunButton.Size = New System.Drawing.Size(126, 23)
         Me.StopRunButton.TabIndex = 1
         Me.StopRunButton.Text = "&Stop"
-        Me.StopRunButton.Tooltip = "Del"
         '
         'DebugForm
         '
