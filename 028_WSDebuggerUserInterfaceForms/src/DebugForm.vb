@@ -130,7 +130,7 @@ Public Class DebugForm
 
                             ' Cast body and binary stream and read data into byte array.
                             Dim serviceTraceLen As Integer = CInt(msg.BodyStream.Length)
-                            Dim bytes(serviceTraceLen) As Byte
+                            Dim bytes(serviceTraceLen - 1) As Byte
                             msg.BodyStream.Read(bytes, 0, serviceTraceLen)
                             Dim xml As String = ByteArrayToString(bytes)
                             Dim trace As ServiceTrace = New ServiceTrace
@@ -445,8 +445,8 @@ Public Class DebugForm
         rowString.Append("ServiceLength: " & item.SubItems(2).Text & vbNewLine)
         rowString.Append("ServerLength: " & item.SubItems(3).Text & vbNewLine)
         rowString.Append("Duration: " & item.SubItems(4).Text & vbNewLine)
-        rowString.Append("Request: " & item.SubItems(5).Text)
-        rowString.Append("Responce: " & item.SubItems(6).Text)
+        rowString.Append("Request: " & item.SubItems(5).Text & vbNewLine)
+        rowString.Append("Responce: " & item.SubItems(6).Text & vbNewLine)
         rowString.Append("ResponceLength: " & item.SubItems(7).Text)
         item = Nothing
         Clipboard.SetText(rowString.ToString)
