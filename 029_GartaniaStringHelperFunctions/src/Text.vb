@@ -23,8 +23,11 @@ Public Class Text
                 Case "{"c
                     depth += 1
 
-                    ' Check for {\* ignore group
-                    If i + 2 < rtf.Length AndAlso rtf(i + 1) = "\"c AndAlso rtf(i + 2) = "*"c Then
+                    ' Check for {\* ignore group or a font table, color table or stylesheet group
+                    If i + 2 < rtf.Length AndAlso rtf(i + 1) = "\"c AndAlso (rtf(i + 2) = "*"c OrElse
+                        String.CompareOrdinal(rtf, i + 1, "\fonttbl", 0, 8) = 0 OrElse
+                        String.CompareOrdinal(rtf, i + 1, "\colortbl", 0, 9) = 0 OrElse
+                        String.CompareOrdinal(rtf, i + 1, "\stylesheet", 0, 11) = 0) Then
                         ' Only the outermost ignored group sets ignoreDepth, so a nested {\* does
                         ' not shorten the ignored range.
                         If Not inIgnoreGroup Then ignoreDepth = depth
@@ -91,8 +94,8 @@ Public Class Text
                     End Select
 
                 Case Else
-                    ' Text outside every group is dropped.
-                    If Not inIgnoreGroup AndAlso depth > 0 Then
+                    ' Text outside every group is dropped, and so are raw line breaks.
+                    If Not inIgnoreGroup AndAlso depth > 0 AndAlso c <> ControlChars.Cr AndAlso c <> ControlChars.Lf Then
                         sb.Append(c)
                     End If
                     i += 1
