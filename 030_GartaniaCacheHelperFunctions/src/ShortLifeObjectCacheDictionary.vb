@@ -35,21 +35,23 @@ Public Class ShortLifeObjectCacheDictionary
     ''' </summary>
     Public Sub DeleteObsoleteObjects(provider As Provider)
         Try
-            If Instance.Count = 0 Then
-                Return
-            End If
-
-            ' Walking from the last index down means each removal leaves the positions still to be
-            ' visited unchanged.
-            For i As Integer = Instance.Count - 1 To 0 Step -1
-                Dim key As String = Instance.Keys(i)
-                If Instance.ContainsKey(key) = True Then
-                    Dim item As ShortLifeObjectCache = Instance.Item(key)
-                    If item Is Nothing OrElse item.IsObsolete() = True Then
-                        Instance.Remove(key)
-                    End If
+            SyncLock Instance
+                If Instance.Count = 0 Then
+                    Return
                 End If
-            Next
+
+                ' Walking from the last index down means each removal leaves the positions still to be
+                ' visited unchanged.
+                For i As Integer = Instance.Count - 1 To 0 Step -1
+                    Dim key As String = Instance.Keys(i)
+                    If Instance.ContainsKey(key) = True Then
+                        Dim item As ShortLifeObjectCache = Instance.Item(key)
+                        If item Is Nothing OrElse item.IsObsolete() = True Then
+                            Instance.Remove(key)
+                        End If
+                    End If
+                Next
+            End SyncLock
 
         Catch ex As Exception
             ShortLifeObjectCache.LogException(provider, ex.ToString(), "13112653")
@@ -63,30 +65,32 @@ Public Class ShortLifeObjectCacheDictionary
     Public Function GetObjectByKeyValues(provider As Provider, typeName As String, tableId As TableId, id As Integer) As GartaNiaObject
         Dim returnObject As GartaNiaObject = Nothing
         Try
-            DeleteObsoleteObjects(provider)
+            SyncLock Instance
+                DeleteObsoleteObjects(provider)
 
-            If Instance.Count = 0 Then
-                Return Nothing
-            End If
+                If Instance.Count = 0 Then
+                    Return Nothing
+                End If
 
-            Dim combinedKey As String = String.Empty
-            combinedKey = ShortLifeObjectCache.ConcatenateKey(provider, typeName, tableId, id)
+                Dim combinedKey As String = String.Empty
+                combinedKey = ShortLifeObjectCache.ConcatenateKey(provider, typeName, tableId, id)
 
-            ' An empty key means the parts failed ValidateKeyProperties.
-            If String.IsNullOrEmpty(combinedKey) = True OrElse Instance.ContainsKey(combinedKey) = False Then
-                Return Nothing
-            End If
+                ' An empty key means the parts failed ValidateKeyProperties.
+                If String.IsNullOrEmpty(combinedKey) = True OrElse Instance.ContainsKey(combinedKey) = False Then
+                    Return Nothing
+                End If
 
-            Dim cachedItem As ShortLifeObjectCache = Instance.Item(combinedKey)
-            If cachedItem Is Nothing OrElse cachedItem.CachedObject Is Nothing Then
-                Return Nothing
-            End If
+                Dim cachedItem As ShortLifeObjectCache = Instance.Item(combinedKey)
+                If cachedItem Is Nothing OrElse cachedItem.CachedObject Is Nothing Then
+                    Return Nothing
+                End If
 
-            Dim clonedCachedObject As Object = cachedItem.CachedObject.Clone()
-            ' A clone that is Nothing or not a GartaNiaObject is returned as Nothing.
-            If clonedCachedObject IsNot Nothing AndAlso TypeOf clonedCachedObject Is GartaNiaObject Then
-                returnObject = TryCast(clonedCachedObject, GartaNiaObject)
-            End If
+                Dim clonedCachedObject As Object = cachedItem.CachedObject.Clone()
+                ' A clone that is Nothing or not a GartaNiaObject is returned as Nothing.
+                If clonedCachedObject IsNot Nothing AndAlso TypeOf clonedCachedObject Is GartaNiaObject Then
+                    returnObject = TryCast(clonedCachedObject, GartaNiaObject)
+                End If
+            End SyncLock
 
         Catch ex As Exception
             ShortLifeObjectCache.LogException(provider, ex.ToString(), "13112651")
@@ -100,30 +104,32 @@ Public Class ShortLifeObjectCacheDictionary
     ''' </summary>
     Public Sub RemoveByIdAndTableid(provider As Provider, tableId As Fundamentals.Enums.TableId, id As Integer)
         Try
-            Select Case tableId
-                Case CType(tableId.unused, tableId)
+            SyncLock Instance
+                Select Case tableId
+                    Case CType(tableId.unused, tableId)
+                        Return
+                    Case Else
+                        ' Continue executing RemoveByTableId
+                End Select
+
+                If id <= 0 Then
                     Return
-                Case Else
-                    ' Continue executing RemoveByTableId
-            End Select
-
-            If id <= 0 Then
-                Return
-            End If
-
-            If Instance.Count = 0 Then
-                Return
-            End If
-
-            For i As Integer = Instance.Count - 1 To 0 Step -1
-                Dim key As String = Instance.Keys(i)
-                If Instance.ContainsKey(key) = True Then
-                    Dim item As ShortLifeObjectCache = Instance.Item(key)
-                    If item Is Nothing OrElse (item.TableId = tableId = True And item.Id = id = True) Then
-                        Instance.Remove(key)
-                    End If
                 End If
-            Next
+
+                If Instance.Count = 0 Then
+                    Return
+                End If
+
+                For i As Integer = Instance.Count - 1 To 0 Step -1
+                    Dim key As String = Instance.Keys(i)
+                    If Instance.ContainsKey(key) = True Then
+                        Dim item As ShortLifeObjectCache = Instance.Item(key)
+                        If item Is Nothing OrElse (item.TableId = tableId = True And item.Id = id = True) Then
+                            Instance.Remove(key)
+                        End If
+                    End If
+                Next
+            End SyncLock
 
         Catch ex As Exception
             ShortLifeObjectCache.LogException(provider, ex.ToString(), "13112652")
