@@ -209,15 +209,21 @@ Public Class IconFromFile
 
             ' Icon.FromHandle rejects a zero handle, so a failed lookup ends in the Catch and
             ' returns Nothing.
-            Using i = Drawing.Icon.FromHandle(shfi.hIcon)
-                ' The bitmap takes the size of the icon the shell returned, not a size fixed
-                ' by is16x16.
-                Dim bmp = New Bitmap(i.Size.Width, i.Size.Height)
-                ' Drawing copies the pixels, so the bitmap stays valid after the Using block
-                ' disposes the Icon.
-                Graphics.FromImage(bmp).DrawIcon(i, 0, 0)
-                Return bmp
-            End Using
+            Try
+                Using i = Drawing.Icon.FromHandle(shfi.hIcon)
+                    ' The bitmap takes the size of the icon the shell returned, not a size fixed
+                    ' by is16x16.
+                    Dim bmp = New Bitmap(i.Size.Width, i.Size.Height)
+                    ' Drawing copies the pixels, so the bitmap stays valid after the Using block
+                    ' disposes the Icon.
+                    Using g = Graphics.FromImage(bmp)
+                        g.DrawIcon(i, 0, 0)
+                    End Using
+                    Return bmp
+                End Using
+            Finally
+                If shfi.hIcon <> IntPtr.Zero Then DestroyIcon(shfi.hIcon)
+            End Try
         Catch ex As Exception
             ' Every failure gives Nothing, so callers must check the result before drawing it.
             Return Nothing
