@@ -67,6 +67,8 @@ Public Class Image
     ByRef pszPath As String, dwFileAttributes As Integer, ByRef psfi As SHFILEINFO,
     cbFileInfo As Integer, uFlags As Integer) As IntPtr
 
+    Private Declare Function DestroyIcon Lib "user32.dll" (hIcon As IntPtr) As Boolean
+
     ''' <summary>
     ''' Fits the image into 96x96 with high-quality bicubic sampling. Returns Nothing on any
     ''' failure.
@@ -84,6 +86,7 @@ Public Class Image
             graph.InterpolationMode = InterpolationMode.HighQualityBicubic
             graph.DrawImage(srcBitmap, New Rectangle(0, 0, newWidth, newHeight), New Rectangle(0, 0, srcBitmap.Width, srcBitmap.Height), GraphicsUnit.Pixel)
             graph.Dispose()
+            srcBitmap.Dispose()
             Return resultBitmap
         Catch ex As Exception
             Return Nothing
@@ -101,11 +104,13 @@ Public Class Image
         Dim newWidth As Integer = image.Width + addSize
         Dim newHeight As Integer = image.Height + addSize
         Dim resultBitmap As New Bitmap(newWidth, newHeight, PixelFormat.Format32bppArgb)
-        Graphics.FromImage(resultBitmap).Clear(Color.White)
-        ' The source is stretched over the whole enlarged canvas rather than padded. The white
-        ' fill shows only through transparent pixels. Example: 100x80 with addSize 10 gives a
-        ' 110x90 stretched image.
-        Graphics.FromImage(resultBitmap).DrawImage(image, 0, 0, newWidth, newHeight)
+        Using canvas As Graphics = Graphics.FromImage(resultBitmap)
+            canvas.Clear(Color.White)
+            ' The source is stretched over the whole enlarged canvas rather than padded. The white
+            ' fill shows only through transparent pixels. Example: 100x80 with addSize 10 gives a
+            ' 110x90 stretched image.
+            canvas.DrawImage(image, 0, 0, newWidth, newHeight)
+        End Using
         Return resultBitmap
     End Function
 
@@ -154,7 +159,9 @@ Public Class Image
     ''' <param name="originalImage">The image that needs to be converted</param>
     ''' <returns>Black and white image.</returns>
     Public Shared Function ConvertToBlackAndWhite(originalImage As System.Drawing.Image, Optional ByVal isDarker As Boolean = False) As System.Drawing.Image
-        Return ConvertToBlackAndWhite(New Bitmap(originalImage), isDarker)
+        Using copy As New Bitmap(originalImage)
+            Return ConvertToBlackAndWhite(copy, isDarker)
+        End Using
     End Function
 
     ''' <summary>
@@ -190,6 +197,7 @@ Public Class Image
             Dim myThumbNail As System.Drawing.Image
             myThumbNail = imgSrc.GetThumbnailImage(desiredSize.Width, desiredSize.Height, myCallback, IntPtr.Zero)
             imgDst = New Bitmap(myThumbNail)
+            myThumbNail.Dispose()
             Dim myImageCodecInfo As System.Drawing.Imaging.ImageCodecInfo
             Dim myEncoder As System.Drawing.Imaging.Encoder
             Dim myEncoderParameter As System.Drawing.Imaging.EncoderParameter
@@ -347,8 +355,9 @@ Public Class Image
             Dim myCallback As System.Drawing.Image.GetThumbnailImageAbort
             myCallback = New System.Drawing.Image.GetThumbnailImageAbort(AddressOf ImageCallback)
 
-            Dim myImage As Bitmap = New Bitmap(srcFileName)
-            Return myImage.GetThumbnailImage(size.Width, size.Height, myCallback, IntPtr.Zero)
+            Using myImage As Bitmap = New Bitmap(srcFileName)
+                Return myImage.GetThumbnailImage(size.Width, size.Height, myCallback, IntPtr.Zero)
+            End Using
         Catch ex As Exception
         End Try
     End Function
@@ -428,17 +437,23 @@ Public Class Image
                     Case 3 'LandScape.
                         ' A half turn keeps the original width and height.
                         img.RotateFlip(RotateFlipType.RotateNoneFlipXY)
+                        orientation.Value(0) = 1
+                        img.SetPropertyItem(orientation)
                         SaveImageToSameLocation(img, photoFileName, originalSize, originalFormat)
 
                     Case 6 'Potrait.
                         ' A quarter turn swaps width and height, so the target size is swapped
                         ' too. A 4000x3000 picture becomes 3000x4000.
                         img.RotateFlip(RotateFlipType.Rotate90FlipNone)
+                        orientation.Value(0) = 1
+                        img.SetPropertyItem(orientation)
                         'Reverse the size for Landscape.
                         SaveImageToSameLocation(img, photoFileName, New Size(originalSize.Height, originalSize.Width), originalFormat)
 
                     Case 8 'Potrait.
                         img.RotateFlip(RotateFlipType.Rotate270FlipNone)
+                        orientation.Value(0) = 1
+                        img.SetPropertyItem(orientation)
                         'Reverse the size for Landscape.
                         SaveImageToSameLocation(img, photoFileName, New Size(originalSize.Height, originalSize.Width), originalFormat)
                     Case Else
@@ -452,6 +467,7 @@ Public Class Image
         Finally
             If img IsNot Nothing Then img.Dispose()
         End Try
+        Return photoFileName
     End Function
 
     ''' <summary>
@@ -803,11 +819,16 @@ Public Class Image
         SHGetFileInfo(sFileName, 0, info, Marshal.SizeOf(info), &H100 Or &H1)
         If info.hIcon <> IntPtr.Zero Then
             Dim ico As Icon = Icon.FromHandle(info.hIcon)
+            Dim smallHandle As IntPtr = info.hIcon
 
             ' SHGFI_ICON alone asks for the large icon, because SHGFI_LARGEICON is zero.
             SHGetFileInfo(sFileName, 0, info, Marshal.SizeOf(info), SHGFI_ICON)
             Dim myNewIcon = Icon.FromHandle(info.hIcon)
-            Return ResizeImage(myNewIcon.ToBitmap(), size)
+            Using iconBitmap As Bitmap = myNewIcon.ToBitmap()
+                If info.hIcon <> smallHandle Then DestroyIcon(info.hIcon)
+                DestroyIcon(smallHandle)
+                Return ResizeImage(iconBitmap, size)
+            End Using
         End If
         Return Nothing
     End Function
@@ -877,6 +898,7 @@ Public Class Image
         Try
             Dim grp As System.Drawing.Image = New Bitmap(sourceBitmap.Width, sourceBitmap.Height, PixelFormat.Format32bppPArgb)
             Dim grfx = Graphics.FromImage(sourceBitmap)
+            grfx.Dispose()
             grfx = Graphics.FromImage(grp)
             grfx.DrawImage(sourceBitmap, 0, 0, sourceBitmap.Width, sourceBitmap.Height)
             Using pen As Pen = New Pen(color, width)
@@ -973,7 +995,12 @@ Public Class Image
             graph.InterpolationMode = InterpolationMode.HighQualityBicubic
             graph.DrawImage(img, rectX, rectY, rectWidth, rectHeight)
             graph.Flush()
-            Return Icon.FromHandle(newIcon.GetHicon)
+            Dim hIcon As IntPtr = newIcon.GetHicon
+            Dim result As Icon = CType(Icon.FromHandle(hIcon).Clone(), Icon)
+            DestroyIcon(hIcon)
+            graph.Dispose()
+            newIcon.Dispose()
+            Return result
         Catch ex As Exception
             Return Nothing
         End Try
@@ -1006,7 +1033,12 @@ Public Class Image
     End Function
 
     Public Shared Function ConvertToIcon(image As System.Drawing.Image) As Icon
-        Return System.Drawing.Icon.FromHandle(New Bitmap(image).GetHicon())
+        Using bmp As New Bitmap(image)
+            Dim hIcon As IntPtr = bmp.GetHicon()
+            Dim result As Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), Icon)
+            DestroyIcon(hIcon)
+            Return result
+        End Using
     End Function
 
 #End Region
