@@ -122,9 +122,9 @@ Public Class ImageUtility
             newWidth = CType(currentWidth * temp, Integer)
         Else
             If (currentHeight < currentWidth) Then
-                temp = desiredHeight / currentWidth
+                temp = desiredWidth / currentWidth
                 newWidth = CType(currentWidth * temp, Integer)
-                newHeight = desiredWidth
+                newHeight = CType(currentHeight * temp, Integer)
             Else
                 temp = desiredHeight / currentHeight
                 newHeight = desiredHeight
@@ -202,7 +202,7 @@ Public Class ImageUtility
             newWidth = Math.Min(currentWidth, windowWidth)
         Else
             If (currentHeight = currentWidth) Then
-                temp = windowHeight / currentHeight
+                temp = Math.Min(windowHeight / currentHeight, windowWidth / currentWidth)
                 newHeight = CType(currentHeight * temp, Integer)
                 newWidth = CType(currentWidth * temp, Integer)
             Else
@@ -264,6 +264,7 @@ Public Class ImageUtility
                         Return thumb_bitmap
                     End Using
                 Else
+                    memoryStream.Position = 0
                     Return New Bitmap(memoryStream)
                 End If
             End Using
