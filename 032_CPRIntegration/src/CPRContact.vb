@@ -332,7 +332,7 @@ Public Class CPRContact
 
             ' Comparing the first 14 digits as integers orders the stamps by time, because the
             ' fields run from year down to second.
-            If (Convert.ToInt64(date1.Substring(0, 14)) < Convert.ToInt64(date2.Substring(0, 14))) Then
+            If date1 Is Nothing OrElse (date2 IsNot Nothing AndAlso Convert.ToInt64(date1.Substring(0, 14)) < Convert.ToInt64(date2.Substring(0, 14))) Then
                 date1 = date2
 
             End If
