@@ -45,8 +45,10 @@ Public Class CPRMethod
             req.ContentLength = body_.Length
 
             'Write the required XML data to the HttpWebRequest stream.
-            req.GetRequestStream.Write(body_, 0, body_.Length)
-            req.GetRequestStream.Flush()
+            Using reqStream As Stream = req.GetRequestStream
+                reqStream.Write(body_, 0, body_.Length)
+                reqStream.Flush()
+            End Using
 
             'Get the server response into an HttpWebResponse.
             Dim rep As HttpWebResponse = req.GetResponse
@@ -70,6 +72,7 @@ Public Class CPRMethod
             If tok.Length = 0 Then
                 ' Without a session cookie the query below would not be tied to the sign-on,
                 ' so stop here.
+                rep.Close()
                 Throw New Exception("NoToken")
             End If
 
@@ -78,10 +81,10 @@ Public Class CPRMethod
             rep.Close()
 
             ' Both service blocks use the same person number and go out in one request.
-            ' CPRContact finds them again by their r attribute. The number is inserted as it
-            ' is.
-            Dim nit2 As String = String.Format("<Service r=""NAVNE3""><CprServiceHeader r=""NAVNE3""><Key><Field r=""AKX"" v=""X"" /><Field r=""PNR"" v=""{0}"" /></Key></CprServiceHeader></Service>", cpr)
-            Dim nit8 As String = String.Format("<Service r=""ADRESSE3""><CprServiceHeader r=""ADRESSE3""><Key><Field r=""AKX"" v=""X"" /><Field r=""PNR"" v=""{0}"" /></Key></CprServiceHeader></Service>", cpr)
+            ' CPRContact finds them again by their r attribute. The number is inserted with
+            ' XML special characters escaped.
+            Dim nit2 As String = String.Format("<Service r=""NAVNE3""><CprServiceHeader r=""NAVNE3""><Key><Field r=""AKX"" v=""X"" /><Field r=""PNR"" v=""{0}"" /></Key></CprServiceHeader></Service>", SecurityElement.Escape(cpr))
+            Dim nit8 As String = String.Format("<Service r=""ADRESSE3""><CprServiceHeader r=""ADRESSE3""><Key><Field r=""AKX"" v=""X"" /><Field r=""PNR"" v=""{0}"" /></Key></CprServiceHeader></Service>", SecurityElement.Escape(cpr))
             Dim srv As String = "<?xml version=""1.0"" encoding=""iso-8859-1"" standalone=""yes""?><Gctp><System r=""CprSoeg"">{0}{1}</System></Gctp>"
             Dim str2 As String = String.Format(srv, nit2, nit8)
 
@@ -100,8 +103,10 @@ Public Class CPRMethod
             req2.ContentLength = body2_.Length
 
             'Write the required XML data to the HttpWebRequest stream.
-            req2.GetRequestStream.Write(body2_, 0, body2_.Length)
-            req2.GetRequestStream.Flush()
+            Using req2Stream As Stream = req2.GetRequestStream
+                req2Stream.Write(body2_, 0, body2_.Length)
+                req2Stream.Flush()
+            End Using
 
             'Get the server response into an HttpWebResponse.
             Dim rep2 As HttpWebResponse = req2.GetResponse
