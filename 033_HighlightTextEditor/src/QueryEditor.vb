@@ -445,13 +445,15 @@ Public Class QueryEditor
         Dim targetSyntaxMode As String = "SQL"
 
         Dim fileName As String = "SQL-Mode.xshd"
-        Dim syntaxModeFolderPath = Path.Combine(TempFolderPath, Path.Combine(TempFolderPath, "Custom"))
+        Dim syntaxModeFolderPath = Path.Combine(TempFolderPath, "Custom")
         Dim highloghtStream As Stream
         Dim codeTemplate As Text.StringBuilder
         Dim xmlDocument As XmlDocument
 
         highloghtStream = highloghtAssembly.GetManifestResourceStream(fileName)
-        codeTemplate = New StringBuilder(New StreamReader(highloghtStream).ReadToEnd())
+        Using highloghtReader As New StreamReader(highloghtStream)
+            codeTemplate = New StringBuilder(highloghtReader.ReadToEnd())
+        End Using
 
         xmlDocument = New XmlDocument()
         xmlDocument.LoadXml(codeTemplate.ToString())
