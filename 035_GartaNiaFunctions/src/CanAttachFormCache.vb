@@ -6,6 +6,7 @@ Imports GartaNia.Fundamentals.Model
 ''' </summary>
 Public Class CanAttachFormCache
     Private Shared _CanAttachFormCache As Dictionary(Of String, Boolean)
+    Private Shared ReadOnly _CacheLock As New Object()
 
     Private Shared ReadOnly Property CanAttachFormCache() As Dictionary(Of String, Boolean)
         Get
@@ -18,7 +19,9 @@ Public Class CanAttachFormCache
     End Property
 
     Public Shared Sub ClearCache()
-        _CanAttachFormCache = Nothing
+        SyncLock _CacheLock
+            _CanAttachFormCache = Nothing
+        End SyncLock
     End Sub
 
     Public Shared Function CanAttachForm(provider As Provider, formId As Integer, attachedFormId As Integer) As Boolean
@@ -30,15 +33,17 @@ Public Class CanAttachFormCache
             ' different entry from "7;12". False answers are cached too.
             Dim key As String = formId.ToString() & ";" & attachedFormId.ToString()
 
-            If CanAttachFormCache.ContainsKey(key) Then
-                Return CanAttachFormCache(key)
-            Else
-                Dim returnValue As Boolean = Fundamentals.Model.MetaForms.Form.CanAttachForm(provider, formId, attachedFormId)
+            SyncLock _CacheLock
+                If CanAttachFormCache.ContainsKey(key) Then
+                    Return CanAttachFormCache(key)
+                Else
+                    Dim returnValue As Boolean = Fundamentals.Model.MetaForms.Form.CanAttachForm(provider, formId, attachedFormId)
 
-                CanAttachFormCache.Add(key, returnValue)
+                    CanAttachFormCache.Add(key, returnValue)
 
-                Return returnValue
-            End If
+                    Return returnValue
+                End If
+            End SyncLock
         End If
     End Function
 End Class
