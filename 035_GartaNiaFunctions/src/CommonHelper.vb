@@ -87,7 +87,6 @@ Public Class CommonHelper
                  ".png",
                  ".jpeg",
                  ".tiff",
-                 ".tif",
                  ".bmp"
 
                 ' The subtype is the extension without its dot, e.g. ".png" gives "image/png".
@@ -95,6 +94,8 @@ Public Class CommonHelper
                 Return $"image/{[extension].Replace(".", "")}"
             Case ".jpg"
                 Return "image/jpeg"
+            Case ".tif"
+                Return "image/tiff"
             Case ".css"
                 Return "text/css"
             Case ".doc"
