@@ -152,10 +152,9 @@ Public Class ConversionServerFix
         Dim regAppIdOfFileType As RegistryKey
         For Each appId In officeAppIdAndTypes.Keys
 
-            ' Array.IndexOf compares case-sensitively, while registry names are not
-            ' case-sensitive. CreateSubKey opens an existing key anyway, so a case mismatch only
-            ' changes the default value written below.
-            If Array.IndexOf(allSubkeys, appId) >= 0 Then
+            ' The search ignores letter case, as registry names do, so an existing key is never
+            ' given the default value written below.
+            If Array.Exists(allSubkeys, Function(s) String.Equals(s, appId, StringComparison.OrdinalIgnoreCase)) Then
                 regAppIdOfFileType = regAppIdKey.OpenSubKey(appId, True)
                 Log.WriteOperationLog(String.Format("{0} key found in HKEY_CLASSES_ROOT\AppID\", appId))
             Else
@@ -237,6 +236,8 @@ Public Class ConversionServerFix
                     ' The loop continues after a failure. Each failure overwrites errorMessage, so
                     ' only the last one is reported.
                     errorMessage = "Updating registry key " & appId & " failed:" & vbCrLf & ex.ToString
+                Finally
+                    If regAppIdOfFileType IsNot Nothing Then regAppIdOfFileType.Close()
                 End Try
             End If
         Next
@@ -300,6 +301,8 @@ Public Class ConversionServerFix
                     regAppIdOfFileType.SetValue("RunAs", userAccount)
                 Catch ex As Exception
                     errorMessage = "Updating registry key " & appId & " failed:" & vbCrLf & ex.ToString
+                Finally
+                    If regAppIdOfFileType IsNot Nothing Then regAppIdOfFileType.Close()
                 End Try
             End If
         Next
@@ -342,6 +345,8 @@ Public Class ConversionServerFix
                 ' Any exception returns an empty string with errorMessage still empty, so the
                 ' caller sees neither a result nor an error.
                 Return String.Empty
+            Finally
+                regKey.Close()
             End Try
         End If
 
@@ -411,9 +416,11 @@ Public Class ConversionServerFix
         ' left to read.
         For Each officeKey As RegistryKey In officeKeysFromCLSID
             Dim officeAppId As Object = officeKey.GetValue("AppId")
-            If officeAppId IsNot Nothing Then officeAppIds.Add(officeAppId.ToString)
-            ' The AppId is removed from every Office automation key, whether it was generated here
-            ' or was already present. False means an absent value does not throw.
+            ' Only an AppId whose marker value was written for it by UpdateRegistry is removed.
+            Dim generatedMarker As Object = officeKey.GetValue(GENERATED_KEY_NAME)
+            If officeAppId Is Nothing OrElse generatedMarker Is Nothing OrElse generatedMarker.ToString <> GENERATED_KEY_NAME & " Id: " & officeAppId.ToString Then Continue For
+            officeAppIds.Add(officeAppId.ToString)
+            ' False means an absent value does not throw.
             officeKey.DeleteValue("AppId", False)
         Next
 
@@ -482,6 +489,8 @@ Public Class ConversionServerFix
                     ConversionServerFix.RunAsKey_SetDefaultLaunchAccessPermissions(regAppIdOfFileType)
                 Catch ex As Exception
                     errorMessage = "Updating registry key " & appId & " failed:" & vbCrLf & ex.ToString
+                Finally
+                    If regAppIdOfFileType IsNot Nothing Then regAppIdOfFileType.Close()
                 End Try
             End If
         Next
@@ -535,6 +544,8 @@ Public Class ConversionServerFix
                     ConversionServerFix.DcomGrantPermisssionsToUser(regAppIdOfFileType, userAccount)
                 Catch ex As Exception
                     errorMessage = "Updating registry key " & appId & " failed:" & vbCrLf & ex.ToString
+                Finally
+                    If regAppIdOfFileType IsNot Nothing Then regAppIdOfFileType.Close()
                 End Try
             End If
         Next
@@ -715,6 +726,8 @@ Public Class ConversionServerFix
             End If
         Catch ex As Exception
             Return ""
+        Finally
+            If runAsKey IsNot Nothing Then runAsKey.Close()
         End Try
     End Function
 
@@ -771,6 +784,7 @@ Public Class ConversionServerFix
         ' replace the existing ACE.
         Dim aceIndex As Integer = 0
         Dim ace As CommonAce = Nothing
+        Dim accountSid As SecurityIdentifier = TryCast(New NTAccount(accountname).Translate(GetType(SecurityIdentifier)), SecurityIdentifier)
         Dim ace1 As GenericAce
         For Each ace1 In acl
             ' Deny ACEs are never edited or matched.
@@ -780,15 +794,9 @@ Public Class ConversionServerFix
             End If
 
             Dim ace_tmp As CommonAce = TryCast(ace1, CommonAce)
-            ' Translate throws IdentityNotMappedException for a SID with no account, and that
-            ' aborts the whole edit.
-            Dim sidAccount As NTAccount = TryCast(ace_tmp.SecurityIdentifier.Translate(GetType(NTAccount)), NTAccount)
-
-            Dim id As String = sidAccount.Value
-
-            ' Substring and case-sensitive match: "Users" also matches "BUILTIN\Remote Desktop
-            ' Users". The last matching ACE wins.
-            If id.Contains(accountname) Then
+            ' ACEs are matched by security identifier, so only the requested account matches.
+            ' The last matching ACE wins.
+            If ace_tmp.SecurityIdentifier = accountSid Then
                 ace = ace_tmp
             End If
             aceIndex += 1
