@@ -289,6 +289,8 @@ Public Class DateTimeHelper
             day = parts(0)
             monthName = parts(1)
             year = parts(2)
+        Else
+            Return DateTime.MinValue
         End If
 
 
@@ -304,7 +306,7 @@ Public Class DateTimeHelper
         ' Abbreviated names are tried before full names.
         month = GetMonthNumber(monthName, culture)
 
-        If month <> 0 Then
+        If month <> 0 AndAlso day >= 1 AndAlso day <= Date.DaysInMonth(year, month) Then
             Return New Date(year, month, day)
         End If
 
