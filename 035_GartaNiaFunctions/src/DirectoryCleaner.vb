@@ -67,7 +67,7 @@ Public NotInheritable Class DirectoryCleaner
                 If Not CanWriteInto(pathStr) Then Throw New UnauthorizedAccessException("Folder is locked or write-protected.")
                 ' Sadece izinlerin onaylanmasını beklemek yeterli olmayabilir; birkac kere sleme konmalı
 
-                Directory.Delete(pathStr, True)
+                Directory.Delete(pathStr)
                 Return True
             Catch ex As UnauthorizedAccessException
                 ' Six attempts with 500 ms after each failure, the last included, add up to at
