@@ -81,9 +81,9 @@ Public Class Document
         Else
             Dim toReturn As Boolean = False
             ' Path.GetExtension keeps the leading dot, so "a.docx" gives ".docx". That text is
-            ' then searched for in the list without a ';' appended.
+            ' then searched for with a ';' appended, in the list with a ';' appended as well.
             Dim tempFileName = System.IO.Path.GetExtension(fileName)
-            If SupportedThumbnailFormat.IndexOf(tempFileName, StringComparison.OrdinalIgnoreCase) > -1 Then toReturn = True
+            If Not String.IsNullOrEmpty(tempFileName) AndAlso (SupportedThumbnailFormat & ";").IndexOf(tempFileName & ";", StringComparison.OrdinalIgnoreCase) > -1 Then toReturn = True
             Return toReturn
         End If
     End Function
@@ -181,6 +181,7 @@ Public Class Document
 
     Public Shared Function GenerateDocumentURL(provider As Providers.WebService.Provider, documentID As Integer, isShortCut As Boolean, Optional intoHTMLTag As Boolean = False, Optional forPDF As Boolean = False) As String
         Dim document As Model.Document = Model.Document.LoadById(provider, documentID)
+        If document Is Nothing Then Return ""
         Dim documentNumber As String = document.Number
         Dim WebSiteBaseUrlSetting As String = Settings.AllSettings(Fundamentals.Model.Setting.SettingEnum.WebSiteBaseUrl).Value.ValueString(Fundamentals.Model.Setting.TypeSetting.AdminSetting)
         ' In Visual Basic, comparing Nothing with "" is True, so an unset base URL also
@@ -215,6 +216,7 @@ Public Class Document
 
     Public Shared Function GenerateDocumentPortalLocatorURL(provider As Providers.WebService.Provider, documentID As Integer, Optional intoHTMLTag As Boolean = False) As String
         Dim document As Model.Document = Model.Document.LoadById(provider, documentID)
+        If document Is Nothing Then Return ""
         Dim documentNumber As String = document.Number
         Dim WebSiteBaseUrlSetting As String = Settings.AllSettings(Fundamentals.Model.Setting.SettingEnum.WebSiteBaseUrl).Value.ValueString(Fundamentals.Model.Setting.TypeSetting.AdminSetting)
         If (WebSiteBaseUrlSetting = "" OrElse WebSiteBaseUrlSetting Is Nothing) Then Return ""
@@ -422,9 +424,9 @@ Public Class Document
     'count matching cases
     Private Shared Function CountMatching(baseText As String, documents As GartaNiaObjectList(Of HierarchyItem)) As Integer
         ' Regex.Escape makes characters such as "(" in the title literal. The pattern allows
-        ' an optional " (n)" or "(n)" suffix and has no end anchor, so for the title "Memo"
-        ' the names "Memo", "Memo (3)", "Memo2" and "Memorandum" all count.
-        Dim pattern = "^" & Regex.Escape(baseText) & "(?: ?\(\d+\))?"
+        ' an optional " (n)" or "(n)" suffix and is anchored at the end, so for the title "Memo"
+        ' the names "Memo" and "Memo (3)" count, while "Memo2" and "Memorandum" do not.
+        Dim pattern = "^" & Regex.Escape(baseText) & "(?: ?\(\d+\))?$"
         Dim amount As Integer = 0
         ' Each item is converted to Organization.Document as it is read, so an item of another
         ' type in the list throws an InvalidCastException.
