@@ -47,7 +47,9 @@ Public Class File
 
     Public Shared Function GenerateFilePortalLocatorURL(provider As Fundamentals.Model.Providers.WebService.Provider, fileID As Integer, Optional intoHTMLTag As Boolean = False) As String
         Dim documentPortalLocatorURL As String
-        Dim filenumber As String = Fundamentals.Model.File.LoadById(provider, fileID, False, False, True, True, False, False).Number
+        Dim loadedFile As Fundamentals.Model.File = Fundamentals.Model.File.LoadById(provider, fileID, False, False, True, True, False, False)
+        If loadedFile Is Nothing Then Return ""
+        Dim filenumber As String = loadedFile.Number
         Dim documentportalSettingsURL As String = Fundamentals.Model.Settings.AllSettings(Fundamentals.Model.Setting.SettingEnum.Document_Number_FolderName).Value.ValueString(Fundamentals.Model.Setting.TypeSetting.AdminSetting)
         If documentportalSettingsURL = "" OrElse documentportalSettingsURL Is Nothing Then
             Return ""

@@ -10,6 +10,9 @@ Public Class FileFolder
     Public Shared Function GenerateFileFolderPortalLocatorURL(ByVal provider As GartaNia.Fundamentals.Model.Providers.WebService.Provider, ByVal fileFolderID As Integer, Optional ByVal intoHTMLTag As Boolean = False) As String
         Dim folder As GartaNia.Fundamentals.Model.FileFolder = GartaNia.Fundamentals.Model.FileFolder.LoadById(provider, fileFolderID, False)
 
+        If folder Is Nothing Then
+            Return ""
+        End If
         Dim fileFolderIDStr As String = folder.Id.ToString
         Dim companyPortalBaseURL As String = Settings.AllSettings(Fundamentals.Model.Setting.SettingEnum.CompanyPortalBaseURL).Value.ValueString(Fundamentals.Model.Setting.TypeSetting.AdminSetting)
         If companyPortalBaseURL = "" OrElse companyPortalBaseURL Is Nothing Then
