@@ -118,7 +118,7 @@ Public Class FileUploadInfo
             ' The relative path is taken from the directory, not the full path, so it holds no
             ' file name. For base "C:\Base" and file "C:\Base\Sub\a.txt" it is "Sub". A file
             ' directly in the base gives "".
-            _RelativePath = Me.DirectoryName.Substring(_BasePath.Length)
+            _RelativePath = Me.DirectoryName.Substring(Math.Min(_BasePath.Length, Me.DirectoryName.Length))
             ' A leading separator of either kind is dropped once, so the relative path does
             ' not start with one.
             If _RelativePath.StartsWith(Path.DirectorySeparatorChar) OrElse _RelativePath.StartsWith(Path.AltDirectorySeparatorChar) Then
