@@ -202,10 +202,16 @@ Namespace Global.GartaNia.Web
 
 
         ''' <summary>
-        ''' The cast maps by numeric value, not by name: each member becomes the
-        ''' CanMoveFileFoldersResult member at the same position.
+        ''' The cast maps by numeric value, not by name: each member up to NameAlreadyExists becomes the
+        ''' CanMoveFileFoldersResult member at the same position. Later members are mapped explicitly.
         ''' </summary>
         Public Shared Function CanMoveFileFolderToMultipleMove(moveResult As CanMoveFileFolderResult) As CanMoveFileFoldersResult
+            Select Case moveResult
+                Case CanMoveFileFolderResult.SourceIsAncestor
+                    Return CanMoveFileFoldersResult.SourceIsAncestor
+                Case CanMoveFileFolderResult.CannotMoveToImageVideEmailFolder, CanMoveFileFolderResult.IncorrectTargetLocation, CanMoveFileFolderResult.TargetLocationCaseLocked
+                    Return CanMoveFileFoldersResult.No
+            End Select
             Return CType(moveResult, CanMoveFileFoldersResult)
         End Function
 
