@@ -200,7 +200,7 @@ Public Class IcsFile
         Dim index As Integer = fileContent.IndexOf(HTML_BODY_START_TAG)
         If index > 0 Then
             fileContent = fileContent.Remove(0, index + HTML_BODY_START_TAG.Length)
-            index = fileContent.IndexOf(BODY_END_TAG)
+            index = fileContent.IndexOf(HTML_BODY_END_TAG)
             If index > 0 Then
                 body = fileContent.Remove(index, fileContent.Length - index)
                 body = body.Replace(vbNewLine + vbTab, "")
@@ -328,8 +328,8 @@ Public Class IcsFile
             ' which would otherwise leave a stray "\;" behind.
             result = result.Replace("&gt\;", ">")
             result = result.Replace("&lt\;", "<")
-            ' &amp is parked as "amp\;" so the catch-all, which deletes "&" and the next 2 to 6
-            ' characters, skips it. It becomes "&" again afterwards.
+            ' &amp is parked as "amp\;" so the catch-all, which deletes "&" followed by 2 to 6
+            ' name characters and a ";", skips it. It becomes "&" again afterwards.
             result = result.Replace("&amp\;", "amp\;")
             result = System.Text.RegularExpressions.Regex.Replace(result, "&lt", "<", _
                      System.Text.RegularExpressions.RegexOptions.IgnoreCase)
@@ -340,7 +340,7 @@ Public Class IcsFile
             result = System.Text.RegularExpressions.Regex.Replace(result, "&reg", "(r)", _
                      System.Text.RegularExpressions.RegexOptions.IgnoreCase)
             ' Remove all others.
-            result = System.Text.RegularExpressions.Regex.Replace(result, "&(.{2,6})", _
+            result = System.Text.RegularExpressions.Regex.Replace(result, "&([a-z0-9#\\]{2,6});", _
                      String.Empty, System.Text.RegularExpressions.RegexOptions.IgnoreCase)
 
             ' make line breaking consistent
