@@ -230,6 +230,9 @@ Public Class MandatoryFieldsHelper
         dDoc.XmlResolver = Nothing
         dDoc.LoadXml(CustomData)
         Dim XMLParent = TryCast(dDoc.SelectSingleNode("customdata"), XmlElement)
+        If XMLParent Is Nothing Then
+            XMLParent = TryCast(dDoc.SelectSingleNode("customData"), XmlElement)
+        End If
         Dim response = True
         For Each XamlControl In MandatoryFieldsListNewDesigner
             If response Then
