@@ -35,12 +35,12 @@ Public Class Offline
 
   ''' <summary>
   ''' A Nothing or empty list yields Undefined. Otherwise the converted list is evaluated with
-  ''' attachment locking on and linked documents counted.
+  ''' the given attachment locking and linked document options.
   ''' </summary>
   Public Shared Function GetResultState(items As Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.HierachyItems.HierarchyItem), Optional lockAttach As Boolean = True, Optional ignoreLinkedDocuments As Boolean = False) As OfflineState
     If items Is Nothing OrElse items.Count = 0 Then Return Fundamentals.Enums.OfflineState.Undefined
 
-    Return GetResultState(items.ToOfflineObjectList, True, False)
+    Return GetResultState(items.ToOfflineObjectList, lockAttach, ignoreLinkedDocuments)
   End Function
   Public Shared Function GetResultState(items As Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.FileFolder)) As OfflineState
     If items Is Nothing OrElse items.Count = 0 Then Return Fundamentals.Enums.OfflineState.Undefined
