@@ -20,11 +20,17 @@ Public Class P
         Public ReadOnly RootTableId As TableId
         Public ReadOnly RootRecordId As Integer
         Public ReadOnly UserId As Integer
+        Public ReadOnly IsObjectPermission As Boolean
 
         Public Sub New(rootTableId As TableId, rootRecordId As Integer, userId As Integer)
             Me.RootTableId = rootTableId
             Me.RootRecordId = rootRecordId
             Me.UserId = userId
+        End Sub
+
+        Public Sub New(rootTableId As TableId, rootRecordId As Integer, userId As Integer, isObjectPermission As Boolean)
+            Me.New(rootTableId, rootRecordId, userId)
+            Me.IsObjectPermission = isObjectPermission
         End Sub
 
         Public Overloads Function Equals(other As DictionaryKey) As Boolean Implements IEquatable(Of DictionaryKey).Equals
@@ -35,7 +41,8 @@ Public Class P
             Else
                 result = RootTableId = other.RootTableId AndAlso
                          RootRecordId = other.RootRecordId AndAlso
-                         UserId = other.UserId
+                         UserId = other.UserId AndAlso
+                         IsObjectPermission = other.IsObjectPermission
             End If
 
             Return result
@@ -266,8 +273,8 @@ Public Class P
     End Function
 
     ''' <summary>
-    ''' Shares the dictionary and key shape with GetRootObjectPermission, so a cached table, record
-    ''' and user entry is returned to both paths.
+    ''' Shares the dictionary with GetRootObjectPermission, but its keys are marked as object
+    ''' permissions, so the two paths never return each other's entries.
     ''' </summary>
     Private Shared Function GetObjectPermission(tableId As TableId, recordId As Integer, provider As Provider, disablePermissionCache As Boolean) As PermissionHashTable
 
@@ -276,7 +283,7 @@ Public Class P
         Else
             RemoveObsoleteEntries()
 
-            Dim key As New DictionaryKey(tableId, recordId, provider.UserId)
+            Dim key As New DictionaryKey(tableId, recordId, provider.UserId, True)
 
             Dim pht As PermissionHashTable = Nothing
 
