@@ -236,9 +236,9 @@ Public Class RangeHeader
 
     Public Function IsPartial() As Boolean
         If Me.ValidationResult = Validity.ValidAndSatisfiable Then
-            ' Compares the raw Suffix with FileSize, e.g. on 200 bytes, 0-199 is partial but 0-200
-            ' is not.
-            Return Me.Suffix < Me.FileSize
+            ' Compares the served length with FileSize, e.g. on 200 bytes, 100- is partial but 0-199
+            ' and 0-200 are not.
+            Return Me.Length < Me.FileSize
         End If
         Return False
     End Function
