@@ -94,6 +94,7 @@ Public Class RegSearch
         ' contains the command line adds its parent, e.g. a match in CLSID\{x}\LocalServer32
         ' adds CLSID\{x}.
         SearchSubKeysByValue(rootKey, searchValue, False, keysToClean)
+        If rootKey IsNot Nothing AndAlso Not keysToClean.Contains(rootKey) Then rootKey.Close()
         Return keysToClean
     End Function
 
@@ -107,6 +108,7 @@ Public Class RegSearch
         ' Excel requires the data to equal the search string exactly, and the key holding that
         ' value is collected itself.
         SearchKeysByValue(rootKey, searchValue, True, keysToClean)
+        If rootKey IsNot Nothing AndAlso Not keysToClean.Contains(rootKey) Then rootKey.Close()
         Return keysToClean
     End Function
 
@@ -122,6 +124,7 @@ Public Class RegSearch
         ' in two separate passes.
         SearchKeysByValue(rootKey, searchValue, False, keysToClean)
         SearchKeysByValue(rootKey, searchValue2, False, keysToClean)
+        If rootKey IsNot Nothing AndAlso Not keysToClean.Contains(rootKey) Then rootKey.Close()
         Return keysToClean
     End Function
 
@@ -268,9 +271,8 @@ Public Class RegSearch
 
         Try
 
-            ' Requires write access. Where only read access is granted, OpenSubKey throws and
-            ' the whole branch counts as not found.
-            Regkey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(Path, True)  'True = Schreibmodus
+            ' Opened read-only, so read access to the key is enough.
+            Regkey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(Path, False)  'False = Lesemodus
 
             If Regkey Is Nothing Then
                 Return String.Empty  ' Pfad nicht gefunden
@@ -340,55 +342,59 @@ Public Class RegSearch
         ' Regkey.Name is the full path, so SearchStr can match any ancestor segment and every
         ' key below a matching one matches too. The data of the first listed value is
         ' returned. A matching key without values continues into its subkeys.
-        If Regkey Is Nothing Then
+        Try
+            If Regkey Is Nothing Then
 
-            Return String.Empty 'Path is not found.
+                Return String.Empty 'Path is not found.
 
-        Else
+            Else
 
-            'Checking if the searchString is contained in key name.
-            If (Not String.IsNullOrEmpty(Regkey.Name) AndAlso Regkey.Name.Contains(SearchStr)) Then
+                'Checking if the searchString is contained in key name.
+                If (Not String.IsNullOrEmpty(Regkey.Name) AndAlso Regkey.Name.Contains(SearchStr)) Then
 
-                'Getting the value.
-                Dim nameValues As String() = Regkey.GetValueNames()
-                If Not nameValues Is Nothing AndAlso nameValues.Length > 0 Then
-                    Return Regkey.GetValue(nameValues(0)).ToString()
+                    'Getting the value.
+                    Dim nameValues As String() = Regkey.GetValueNames()
+                    If Not nameValues Is Nothing AndAlso nameValues.Length > 0 Then
+                        Return Regkey.GetValue(nameValues(0)).ToString()
+                    End If
+
                 End If
 
+                'Getting subfolders.
+                If Regkey.SubKeyCount > 0 Then
+
+                    Try
+
+                        For Each SubKeyName As String In Regkey.GetSubKeyNames()
+
+                            SubString = SearchDataByKeyName(Path & SubKeyName & "\\", SearchStr)
+
+                            If SubString <> String.Empty Then
+
+                                Return SubString
+
+                            End If
+
+                        Next
+
+
+                    Catch ex As Exception
+
+                        ' An exception while listing or searching subkeys ends this branch with an
+                        ' empty result.
+                        Return String.Empty 'Key is not found in subfolders.
+
+                    End Try
+
+                End If
+
+                ' Key was not found in subfolder.
+                Return SubString
+
             End If
-
-            'Getting subfolders.
-            If Regkey.SubKeyCount > 0 Then
-
-                Try
-
-                    For Each SubKeyName As String In Regkey.GetSubKeyNames()
-
-                        SubString = SearchDataByKeyName(Path & SubKeyName & "\\", SearchStr)
-
-                        If SubString <> String.Empty Then
-
-                            Return SubString
-
-                        End If
-
-                    Next
-
-
-                Catch ex As Exception
-
-                    ' An exception while listing or searching subkeys ends this branch with an
-                    ' empty result.
-                    Return String.Empty 'Key is not found in subfolders.
-
-                End Try
-
-            End If
-
-            ' Key was not found in subfolder.
-            Return SubString
-
-        End If
+        Finally
+            If Regkey IsNot Nothing Then Regkey.Close()
+        End Try
 
     End Function
 
@@ -428,7 +434,7 @@ Public Class RegSearch
         'Iterating over the subfolder.
         If parentKey.SubKeyCount > 0 Then
             For Each subKeyName In parentKey.GetSubKeyNames()
-                Dim subKey As RegistryKey
+                Dim subKey As RegistryKey = Nothing
 
                 Try
                     ' A writable handle is tried first, since values can only be set through
@@ -444,6 +450,7 @@ Public Class RegSearch
                 ' Recursion depth follows the depth of the registry tree below the starting
                 ' key.
                 SearchKeysByValue(subKey, searchStr, searchEqual, foundKeys)
+                If subKey IsNot Nothing AndAlso Not foundKeys.Contains(subKey) Then subKey.Close()
             Next
         End If
 
@@ -472,7 +479,7 @@ Public Class RegSearch
         'Iterating over the subfolder.
         If parentKey.SubKeyCount > 0 Then
             For Each subKeyName In parentKey.GetSubKeyNames()
-                Dim subKey As RegistryKey
+                Dim subKey As RegistryKey = Nothing
 
                 Try
                     subKey = parentKey.OpenSubKey(subKeyName, True)
@@ -493,6 +500,7 @@ Public Class RegSearch
                         foundKeys.Add(parentKey)
                     End If
                     SearchSubKeysByValue(subKey, searchStr, searchEqual, foundKeys)
+                    If Not foundKeys.Contains(subKey) Then subKey.Close()
                 End If
 
             Next
@@ -584,7 +592,7 @@ Public Class RegSearch
     Public Shared Sub RegistryKey_AllowUserToEditValue(ByRef key As RegistryKey)
         Try
             Dim userName As String = Environment.UserDomainName & "\" & Environment.UserName
-            Dim regSecurity As New RegistrySecurity()
+            Dim regSecurity As RegistrySecurity = key.GetAccessControl()
             ' InheritanceFlags.None limits the rule to this key, not its subkeys.
             regSecurity.AddAccessRule(New RegistryAccessRule(userName, RegistryRights.ReadKey Or RegistryRights.WriteKey, InheritanceFlags.None, PropagationFlags.None, AccessControlType.Allow))
             ' Failures are swallowed, so the SetValue that follows is still attempted.
