@@ -100,12 +100,12 @@ Public Class UserCache
             Dim newUserInformation As UserInformation = UserInformation.LoadById(provider, UserInformationId)
 
             ' The id -2 gets UserId -2 set before it is stored.
-            If UserInformationId = -2 Then
+            If UserInformationId = -2 AndAlso Not IsNothing(newUserInformation) Then
                 newUserInformation.UserId = -2
             End If
 
             If Not IsNothing(newUserInformation) Then
-                UserInformationCache.Add(newUserInformation.UserId, newUserInformation)
+                UserInformationCache(UserInformationId) = newUserInformation
             End If
 
             Return newUserInformation
