@@ -7,12 +7,15 @@ Imports GartaNia.Fundamentals.Model.MetaForms
 ''' </summary>
 Public Class MetaFormCache
 	Private Shared _MetaFormCache As Dictionary(Of Integer, Form)
+	Private Shared ReadOnly _MetaFormCacheLock As New Object
 
 	Private Shared ReadOnly Property MetaFormCache As Dictionary(Of Integer, Form)
 		Get
-			If (_MetaFormCache Is Nothing) Then _MetaFormCache = New Dictionary(Of Integer, Form)
+			SyncLock (_MetaFormCacheLock)
+				If (_MetaFormCache Is Nothing) Then _MetaFormCache = New Dictionary(Of Integer, Form)
 
-			Return _MetaFormCache
+				Return _MetaFormCache
+			End SyncLock
 		End Get
 	End Property
 
@@ -20,7 +23,7 @@ Public Class MetaFormCache
 		Get
 			' The check, the load and the Add run under one lock, so two callers for the same
 			' id cannot both Add it, which would throw on the duplicate key.
-			SyncLock (MetaFormCache)
+			SyncLock (_MetaFormCacheLock)
 				If MetaFormCache.ContainsKey(formId) Then
 					Return MetaFormCache.Item(formId)
 				End If
@@ -64,13 +67,17 @@ Public Class MetaFormCache
 				Return
 			End If
 
-			If _MetaFormCache Is Nothing Then _MetaFormCache = New Dictionary(Of Integer, Form)
-			If MetaFormCache.ContainsKey(formId) = False Then MetaFormCache.Add(formId, value)
+			SyncLock (_MetaFormCacheLock)
+				If _MetaFormCache Is Nothing Then _MetaFormCache = New Dictionary(Of Integer, Form)
+				If MetaFormCache.ContainsKey(formId) = False Then MetaFormCache.Add(formId, value)
+			End SyncLock
 		End Set
 	End Property
 
 	Public Shared Sub ClearCache()
-		_MetaFormCache = Nothing
+		SyncLock (_MetaFormCacheLock)
+			_MetaFormCache = Nothing
+		End SyncLock
 	End Sub
 End Class
 
