@@ -100,7 +100,7 @@ Public Class PUnitModel
                 Dim createHit As Boolean = True
                 If hit._source.VrproduktionsEnhed.livsforloeb IsNot Nothing Then
                     Dim livsforloeb As LivsforloebClass = hit._source.VrproduktionsEnhed.livsforloeb?.FirstOrDefault()
-                    If Not livsforloeb Is Nothing Then
+                    If Not livsforloeb Is Nothing AndAlso livsforloeb.periode IsNot Nothing Then
                         Dim gyldigTil As Date
                         ' Date.TryParse uses the current culture, so which end date formats are
                         ' accepted depends on the machine settings.
