@@ -29,9 +29,9 @@ Public Class Email
 
         Dim other As Email = obj
 
-        ' Primary is Boolean?, so if either side is Nothing the comparison yields Nothing. If
-        ' treats that as False, and the emails compare unequal.
-        If TypeId = other.TypeId AndAlso bh = other.bh AndAlso Primary = other.Primary Then
+        ' Primary is Boolean?, so it is compared with Nullable.Equals, which treats two
+        ' Nothing values as equal and Nothing against a value as unequal.
+        If TypeId = other.TypeId AndAlso bh = other.bh AndAlso System.Nullable.Equals(Primary, other.Primary) Then
             Return True
         Else
             Return False
