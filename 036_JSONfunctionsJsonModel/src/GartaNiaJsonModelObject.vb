@@ -62,51 +62,47 @@ Public MustInherit Class GartaNiaJsonModelObject
         Dim jsonObj = JsonConvert.DeserializeObject(Of JObject)(JsonConvert.SerializeXmlNode(doc, Newtonsoft.Json.Formatting.Indented, True))
         Dim dictionary As Dictionary(Of String, Object) = Nothing
 
-        Try
-            dictionary = jsonObj.ToObject(Of Dictionary(Of String, Object))()
+        dictionary = jsonObj.ToObject(Of Dictionary(Of String, Object))()
 
-            ' A lone "row" key means there are no fields of their own. The check is repeated
-            ' after "conversation" is removed, so data that holds only a conversation also
-            ' yields Nothing.
+        ' A lone "row" key means there are no fields of their own. The check is repeated
+        ' after "conversation" is removed, so data that holds only a conversation also
+        ' yields Nothing.
+        If dictionary.Keys.Count = 1 AndAlso dictionary.ContainsKey("row") Then Return Nothing
+
+        If dictionary.Keys.Count > 0 Then
+            dictionary.Remove("conversation")
+
             If dictionary.Keys.Count = 1 AndAlso dictionary.ContainsKey("row") Then Return Nothing
 
-            If dictionary.Keys.Count > 0 Then
-                dictionary.Remove("conversation")
+            For Each dateField In GetListOfDateFields(provider)
 
-                If dictionary.Keys.Count = 1 AndAlso dictionary.ContainsKey("row") Then Return Nothing
+                If dictionary.ContainsKey(dateField.Name.ToLower()) Then
 
-                For Each dateField In GetListOfDateFields(provider)
+                    'Converting fields to Yyyy-mm-dd
+                    Dim oldDate As Object = New Object
+                    Dim aux As Double
 
-                    If dictionary.ContainsKey(dateField.Name.ToLower()) Then
+                    If dictionary.TryGetValue(dateField.Name.ToLower(), oldDate) AndAlso oldDate IsNot Nothing _
+                        AndAlso Double.TryParse(oldDate.ToString(), aux) Then
 
-                        'Converting fields to Yyyy-mm-dd
-                        Dim oldDate As Object = New Object
-                        Dim aux As Double
+                        Dim dt As Date
 
-                        If dictionary.TryGetValue(dateField.Name.ToLower(), oldDate) AndAlso oldDate IsNot Nothing _
-                            AndAlso Double.TryParse(oldDate.ToString(), aux) Then
+                        Try
+                            ' The value is an OLE Automation day number: 2.5 gives
+                            ' 1900-01-01. Numbers outside the supported range become
+                            ' Date.MinValue, written as 0001-01-01.
+                            dt = Date.FromOADate(aux)
 
-                            Dim dt As Date
+                        Catch ex As Exception
+                            dt = Date.MinValue
+                        End Try
 
-                            Try
-                                ' The value is an OLE Automation day number: 2.5 gives
-                                ' 1900-01-01. Numbers outside the supported range become
-                                ' Date.MinValue, written as 0001-01-01.
-                                dt = Date.FromOADate(aux)
-
-                            Catch ex As Exception
-                                dt = Date.MinValue
-                            End Try
-
-                            dictionary(dateField.Name.ToLower()) = dt.ToString(GetDateFieldFormat())
-                        End If
-
+                        dictionary(dateField.Name.ToLower()) = dt.ToString(GetDateFieldFormat())
                     End If
-                Next
-            End If
 
-        Catch ex As Exception
-        End Try
+                End If
+            Next
+        End If
 
         If applyBeforeSuffix Then
             dictionary = UpdateDictionaryKeysForCustomDataBefore(dictionary)
