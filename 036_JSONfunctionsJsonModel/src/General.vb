@@ -12,10 +12,10 @@ Public Class General
     End Function
 
     ''' <summary>
-    ''' Always False, so no instance equals anything, not even itself.
+    ''' An instance equals only itself.
     ''' </summary>
     Public Overrides Function Equals(obj As Object) As Boolean
-        Return False
+        Return ReferenceEquals(Me, obj)
     End Function
 
     Public Shared Function FromJson(Of T)(json As String) As T
