@@ -44,7 +44,7 @@ Namespace Global.JSON_functions
 				' A missing entry marks the result False, but the loop still goes on to the
 				' remaining documents.
 				If currentEnvelopeDocument Is Nothing OrElse currentEnvelopeDocument.Document Is Nothing Then
-					msgForOperationLog = String.Format("ProcessUnlockDocuments: envelope: InternalEnvelopeId - {0} CurrentEnvelopeDocument or CurrentEnvelopeDocument.Document is nothing", envelope.InternalEnvelopeId)
+					msgForOperationLog = msgForOperationLog & vbNewLine & String.Format("ProcessUnlockDocuments: envelope: InternalEnvelopeId - {0} CurrentEnvelopeDocument or CurrentEnvelopeDocument.Document is nothing", envelope.InternalEnvelopeId)
 					result = False
 					Continue For
 				End If
