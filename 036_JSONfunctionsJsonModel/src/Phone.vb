@@ -30,9 +30,9 @@ Public Class Phone
 
         Dim other As Phone = obj
 
-        ' Primary is Boolean?, so if either side is Nothing the comparison yields Nothing. If
-        ' treats that as False, and the phones compare unequal.
-        If TypeId = other.TypeId AndAlso Number = other.Number AndAlso Primary = other.Primary Then
+        ' Primary is Boolean?, so it is compared with Nullable.Equals, which treats two Nothing
+        ' values as equal and Nothing against a value as unequal.
+        If TypeId = other.TypeId AndAlso Number = other.Number AndAlso Nullable.Equals(Primary, other.Primary) Then
             Return True
         Else
             Return False
