@@ -422,7 +422,7 @@ Partial Public Class DocxDocument
             End If
 
         Catch ex As Exception
-
+            GartaNia.Functions.EventViewerLog.WriteEventViewerLog("OpenXml Integration", ex.ToString, EventLogEntryType.Error, GartaNia.Functions.EventViewerLog.EventId.OpenXml_Integration, GartaNia.Functions.EventViewerLog.CategoryId.None)
         End Try
 
         ' Any exception in the lookups or inserts is swallowed, and False is returned.
