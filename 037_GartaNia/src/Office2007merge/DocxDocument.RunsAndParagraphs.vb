@@ -75,7 +75,7 @@ Namespace Office2007merge
                     Dim nextPara As OpenXmlElement = pg.NextSibling
                     ' With no startRun this call removes pg whole, since pg is not endParagraph.
                     RemoveTextRunsFromParagraph(pg, endParagraph, endRun)
-                    pg = CType(nextPara, Paragraph)
+                    pg = TryCast(nextPara, Paragraph)
 
                 End While
 
@@ -314,7 +314,7 @@ Namespace Office2007merge
             ' Before/after text and case switches apply only to non-empty values and never to
             ' tables or hyperlinks.
             If Not String.IsNullOrEmpty(newValue) AndAlso (newValueType <> MergeValueType.Text_Table) AndAlso newValueType <> MergeValueType.Text_Hyperlink Then 'If the merge field contains Formatting instructions Before and/or After merge field (for text and numeric, find, replace, blank, relpace), append them to the result
-                If Not String.IsNullOrEmpty(mergeField.TextBefore) OrElse Not String.IsNullOrEmpty(mergeField.TextAfter) Then
+                If (Not String.IsNullOrEmpty(mergeField.TextBefore) OrElse Not String.IsNullOrEmpty(mergeField.TextAfter)) AndAlso newValueType <> MergeValueType.Text_PNG_Image AndAlso newValueType <> MergeValueType.Text_SimpleGrid Then
 
                     If String.IsNullOrEmpty(newValue) Then newValue = String.Empty
                     newValueType = MergeValueType.Text_Plain
