@@ -38,10 +38,10 @@ Partial Public Class DocxDocument
         ' stream.
         Using f As WordprocessingDocument = WordprocessingDocument.Open(Me.InputFileName, True)
             ' Add a new alternative format import part.
-            Dim relId As String = "AltChunkId5"
             Dim docPart As MainDocumentPart = f.MainDocumentPart
-            ' The relationship id is fixed, so every call on the same file uses the same id.
-            Dim chunk As AlternativeFormatImportPart = docPart.AddAlternativeFormatImportPart(AlternativeFormatImportPartType.WordprocessingML, relId)
+            ' The package assigns a new relationship id on each call.
+            Dim chunk As AlternativeFormatImportPart = docPart.AddAlternativeFormatImportPart(AlternativeFormatImportPartType.WordprocessingML)
+            Dim relId As String = docPart.GetIdOfPart(chunk)
 
             ' FileMode.Open requires the inserted file to exist.
             Using fileStream As FileStream = File.Open(path, FileMode.Open)
@@ -76,23 +76,28 @@ Partial Public Class DocxDocument
                     ' contains "cannot access" waits 300 ms before the next try, so the worst case
                     ' adds about 3 seconds. Other IOExceptions retry at once, and any other
                     ' exception leaves Merge.
+                    Dim lastError As IOException = Nothing
                     While wordDoc Is Nothing And count < retry
                         Try
                             wordDoc = WordprocessingDocument.Open(Me.InputFileName, True)
                         Catch ex As IOException
+                            lastError = ex
                             If ex.Message.Contains("cannot access") Then
                                 Threading.Thread.Sleep(timeOut)
                             End If
                         End Try
                         count += 1
                     End While
+                    If wordDoc Is Nothing AndAlso lastError IsNot Nothing Then
+                        Throw lastError
+                    End If
 
                 ElseIf Me.InputStream IsNot Nothing Then
                     wordDoc = WordprocessingDocument.Open(Me.InputStream, True)
                 End If
 
-                ' If every try failed, wordDoc is still Nothing and Merge returns without merging
-                ' and without raising an error.
+                ' With neither an input file name nor an input stream, wordDoc is still Nothing and
+                ' Merge returns without merging and without raising an error.
                 If wordDoc IsNot Nothing Then
 
                     If Me.InsertpageBreakAfterMerge Then
@@ -313,12 +318,17 @@ Partial Public Class DocxDocument
     Private Sub UpdateTableOfContents(wordDoc As WordprocessingDocument)
         ' First throws when the document has no settings part.
         Dim documentSettingsPart1 = wordDoc.MainDocumentPart.GetPartsOfType(Of DocumentSettingsPart)().First()
-        Dim updateFields As New UpdateFieldsOnOpen() With {
-            .Val = New OnOffValue(True)
-        }
-        ' This adds an UpdateFieldsOnOpen element as the first child of the settings, and each
-        ' call adds another one.
-        documentSettingsPart1.Settings.PrependChild(Of UpdateFieldsOnOpen)(updateFields)
+        Dim updateFields As UpdateFieldsOnOpen = documentSettingsPart1.Settings.GetFirstChild(Of UpdateFieldsOnOpen)()
+        ' An existing UpdateFieldsOnOpen element is reused; otherwise one is added as the first
+        ' child of the settings.
+        If updateFields IsNot Nothing Then
+            updateFields.Val = New OnOffValue(True)
+        Else
+            updateFields = New UpdateFieldsOnOpen() With {
+                .Val = New OnOffValue(True)
+            }
+            documentSettingsPart1.Settings.PrependChild(Of UpdateFieldsOnOpen)(updateFields)
+        End If
         documentSettingsPart1.Settings.Save()
     End Sub
 
