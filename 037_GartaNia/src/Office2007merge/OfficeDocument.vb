@@ -251,8 +251,8 @@ Public MustInherit Class OfficeDocument
 	''' In this method, check if custom properties exists. Create them if they don't exists
 	''' </summary>
 	Private Sub CheckCreateCustomProperties()
-		' The part is added only when custom properties will actually be assigned; only
-		' InputFileName is opened here, InputStream is never used.
+		' The part is added only when custom properties will actually be assigned; InputFileName
+		' is opened here, or InputStream when no file name is set.
 		If OpenXmlPropertySet Is Nothing OrElse Not OpenXmlPropertySet.AssignProperties OrElse OpenXmlPropertySet.CustomPropertyNames Is Nothing OrElse OpenXmlPropertySet.CustomPropertyNames.Length = 0 Then Exit Sub
 		Dim openXmlDocument As Package
 		Try
@@ -282,7 +282,11 @@ Public MustInherit Class OfficeDocument
 		' XML package.
 		While startTime < waitTimeForLockedFiles
 			Try
-				result = Package.Open(InputFileName, FileMode.Open, FileAccess.ReadWrite)
+				If String.IsNullOrEmpty(InputFileName) AndAlso InputStream IsNot Nothing Then
+					result = Package.Open(InputStream, FileMode.Open, FileAccess.ReadWrite)
+				Else
+					result = Package.Open(InputFileName, FileMode.Open, FileAccess.ReadWrite)
+				End If
 			Catch ex As FileFormatException
 				'do nothing because this is not the type of open XML file we are interested in.
 			Catch ex As Exception
