@@ -40,8 +40,8 @@ Public Class OpenXmlDocument
             asLicense.SetLicense("Aspose.Total.lic")
             Dim definedNames As List(Of DefinedNameVal)
             Try
-                ' Opened editable, so a read-only or locked file lands in the Catch.
-                Using excelDoc As DocumentFormat.OpenXml.Packaging.SpreadsheetDocument = DocumentFormat.OpenXml.Packaging.SpreadsheetDocument.Open(fileName, True)
+                ' Opened read-only, so a file that cannot be opened lands in the Catch.
+                Using excelDoc As DocumentFormat.OpenXml.Packaging.SpreadsheetDocument = DocumentFormat.OpenXml.Packaging.SpreadsheetDocument.Open(fileName, False)
                     definedNames = XlsxDocument.BuildDefinedNamesTable(excelDoc.WorkbookPart.Workbook)
                     excelDoc.Dispose()
                     excelDoc.Dispose()
