@@ -144,10 +144,11 @@ Namespace Office2007merge
         End Sub
         Private Sub FixFormulas(worksheetPart As WorksheetPart)
             'Grösse des Worksheets überprüfen
-            Dim worksheetstream As IO.Stream = worksheetPart.GetStream(System.IO.FileMode.Open, System.IO.FileAccess.Read)
-            ' This is the same megabyte limit as in GetWorksheetPart; an oversized sheet keeps its
-            ' formulas unmarked.
-            If MyBase.OpenXmlPropertySet.Max_Worksheet_Length > 0 AndAlso worksheetstream.Length > MyBase.OpenXmlPropertySet.Max_Worksheet_Length * 1024 * 1024 Then Exit Sub
+            Using worksheetstream As IO.Stream = worksheetPart.GetStream(System.IO.FileMode.Open, System.IO.FileAccess.Read)
+                ' This is the same megabyte limit as in GetWorksheetPart; an oversized sheet keeps its
+                ' formulas unmarked.
+                If MyBase.OpenXmlPropertySet.Max_Worksheet_Length > 0 AndAlso worksheetstream.Length > MyBase.OpenXmlPropertySet.Max_Worksheet_Length * 1024 * 1024 Then Exit Sub
+            End Using
 
             Dim XmlDocument As New Xml.XmlDocument
 
@@ -447,11 +448,12 @@ Namespace Office2007merge
                 Dim relationshipId As String = spreadSheet.WorkbookPart.Workbook.Descendants(Of Sheet)().Where(Function(s) worksheetName.Equals(s.Name)).First.Id
                 sheet = DirectCast(spreadSheet.WorkbookPart.GetPartById(relationshipId), WorksheetPart)
                 'Max Stream Länge checken
-                Dim worksheetstream As IO.Stream = sheet.GetStream(System.IO.FileMode.Open, System.IO.FileAccess.Read)
-                ' Max_Worksheet_Length is in megabytes. For example, 5 allows up to 5 * 1024 *
-                ' 1024 = 5,242,880 bytes, and zero or less turns the check off. An oversized sheet
-                ' is treated like a missing one.
-                If MyBase.OpenXmlPropertySet.Max_Worksheet_Length > 0 AndAlso worksheetstream.Length > MyBase.OpenXmlPropertySet.Max_Worksheet_Length * 1024 * 1024 Then Return Nothing
+                Using worksheetstream As IO.Stream = sheet.GetStream(System.IO.FileMode.Open, System.IO.FileAccess.Read)
+                    ' Max_Worksheet_Length is in megabytes. For example, 5 allows up to 5 * 1024 *
+                    ' 1024 = 5,242,880 bytes, and zero or less turns the check off. An oversized sheet
+                    ' is treated like a missing one.
+                    If MyBase.OpenXmlPropertySet.Max_Worksheet_Length > 0 AndAlso worksheetstream.Length > MyBase.OpenXmlPropertySet.Max_Worksheet_Length * 1024 * 1024 Then Return Nothing
+                End Using
             Catch
 
             End Try
@@ -485,6 +487,9 @@ Namespace Office2007merge
                     If String.IsNullOrEmpty(newValue) Then
                         InputTargetCell.CellValue = Nothing
                         InputTargetCell.DataType = Nothing
+                        If newValueType = Fundamentals.Enums.MergeValueType.SimpleGridElement Then
+                            MergeSimpleGrid(spreadSheet, cellName, newValue)
+                        End If
                     Else
                         Select Case newValueType
                             Case Fundamentals.Enums.MergeValueType.Numeric
@@ -620,14 +625,14 @@ Namespace Office2007merge
             If (relativeRowNumbers < 0) Then
                 'Versatz anpassen und PointerRow nach unten verschieben
                 'Von letztem Eintrag nach unten
-                cellSelection = cellSelection.GetDownCell()
+                If count > 0 Then cellSelection = cellSelection.GetDownCell()
                 For index As Integer = 1 To System.Math.Abs(relativeRowNumbers)
                     RemoveRow(spreadSheet, workSheetPart, cellSelection)
                 Next
             ElseIf (relativeRowNumbers > 0) Then
                 'Versatz anpassen und PointerRow nach unten verschieben
                 MoveAllRows(CUInt(CInt(cellName.StartRow) + 1), workSheetPart, relativeRowNumbers)
-                MoveAllNamedCellsBelow(spreadSheet, cellName.SheetName, CInt(cellName.StartRow) + 1, relativeRowNumbers)
+                MoveAllNamedCellsBelow(spreadSheet, cellName.SheetName, CInt(cellName.StartRow), relativeRowNumbers)
             End If
 
             masterSelection = cellName
@@ -720,9 +725,9 @@ Namespace Office2007merge
 
             Dim definedNames As DefinedNames = workbook.GetFirstChild(Of DefinedNames)()
 
-            ' Matching is on the exact text Sheet!$Col$Row, so only unquoted single-cell names are
+            ' Matching is on the exact text Sheet!$Col$Row, so only single-cell names are
             ' found and ranges never match.
-            Dim cellname As String = sheetName + "!$" + ColumnName + "$" + RowIndex
+            Dim cellname As String = FormatSheetReference(sheetName) + "!$" + ColumnName + "$" + RowIndex
 
             Dim queryResult = From name As DefinedName In definedNames.Descendants(Of DefinedName)() Where (name.InnerText = cellname)
 
@@ -731,6 +736,12 @@ Namespace Office2007merge
             Else
                 Return queryResult.First()
             End If
+        End Function
+        Private Shared Function FormatSheetReference(sheetName As String) As String
+            If sheetName IsNot Nothing AndAlso sheetName.Contains(" ") Then
+                Return "'" + sheetName.Replace("'", "''") + "'"
+            End If
+            Return sheetName
         End Function
         ''' <summary>
         ''' Move the Row by the given horizontalRowDelta starting with the given vertical index.
@@ -772,7 +783,7 @@ Namespace Office2007merge
             If workbook Is Nothing OrElse workbook.ChildElements.Count = 0 Then Exit Sub
 
             Dim definedNames As DefinedNames = workbook.GetFirstChild(Of DefinedNames)()
-            Dim cellname As String = sheetName + "!$" + ColumnName + "$" + RowIndex
+            Dim cellname As String = FormatSheetReference(sheetName) + "!$" + ColumnName + "$" + RowIndex
 
             Dim queryResult = From name As DefinedName In definedNames.Descendants(Of DefinedName)() Where (name.InnerText = cellname)
             ' A name is added only when none points at this cell yet. Re-merging therefore does
@@ -837,19 +848,20 @@ Namespace Office2007merge
                             ' Only names starting strictly below initialRowIndex move; a name on
                             ' that row keeps its place. For a range the end row moves too:
                             ' Sheet1!$B$8:$D$12 shifted by 3 becomes Sheet1!$B$11:$D$15.
-                            If CInt(startRowIndexString) > initialRowIndex Then
+                            Dim startRowIndexValue As Integer
+                            If Integer.TryParse(startRowIndexString, startRowIndexValue) AndAlso startRowIndexValue > initialRowIndex Then
                                 'nur die Zeile umbenennen
-                                Dim newRowIndex = CInt(startRowIndexString) + rowAmount
+                                Dim newRowIndex = startRowIndexValue + rowAmount
                                 Dim newRowIndexString = newRowIndex.ToString
                                 Dim newDefinedNameString As String = String.Empty
                                 If coordList.Length > 3 Then
                                     Dim endRowIndex As Integer
                                     If Integer.TryParse(endColumnIndex, endRowIndex) Then endColumnIndex = (endRowIndex + rowAmount).ToString
-                                    ' The sheet part is written back without the single quotes
-                                    ' trimmed above.
-                                    newDefinedNameString = tablename + "!$" + columnName + "$" + newRowIndexString + ":$" + startColumnIndex + "$" + endColumnIndex
+                                    ' The sheet part is written back quoted again when its
+                                    ' name needs it.
+                                    newDefinedNameString = FormatSheetReference(tablename) + "!$" + columnName + "$" + newRowIndexString + ":$" + startColumnIndex + "$" + endColumnIndex
                                 Else
-                                    newDefinedNameString = tablename + "!$" + columnName + "$" + newRowIndexString
+                                    newDefinedNameString = FormatSheetReference(tablename) + "!$" + columnName + "$" + newRowIndexString
                                 End If
 
                                 'Entweder Single oder Startindex erster Tabellenzeile
@@ -875,10 +887,12 @@ Namespace Office2007merge
             'Alles muss auch beim globalen welches später berechnet wird verschoben werden
             For Each Cell As DefinedNameVal In GlobalDefinedNamesList
                 If Cell.SheetName = sheetName Then
-                    If CDbl(Cell.StartRow) > initialRowIndex Then
-                        Cell.StartRow = CInt(Cell.StartRow) + rowAmount
-                        If Not String.IsNullOrEmpty(Cell.EndRow) Then
-                            Cell.EndRow = CInt(Cell.EndRow) + rowAmount
+                    Dim globalStartRow As Integer
+                    If Integer.TryParse(Cell.StartRow, globalStartRow) AndAlso globalStartRow > initialRowIndex Then
+                        Cell.StartRow = globalStartRow + rowAmount
+                        Dim globalEndRow As Integer
+                        If Integer.TryParse(Cell.EndRow, globalEndRow) Then
+                            Cell.EndRow = globalEndRow + rowAmount
                         End If
                     End If
                 End If
