@@ -30,6 +30,15 @@ Public Class PartReperesentation
     ''' False and holds it False during its write.
     ''' </summary>
     Public Shared Flag As Boolean = True
+    Private Shared ReadOnly FlagLock As New Object()
+
+    Private Shared Function TryTakeFlag() As Boolean
+        SyncLock FlagLock
+            If PartReperesentation.Flag = False Then Return False
+            PartReperesentation.Flag = False
+            Return True
+        End SyncLock
+    End Function
     Private Const rNamespace As String = "http://schemas.openxmlformats.org/officeDocument/2006/relationships"
     Private Const workBookNamespace As String = "http://schemas.openxmlformats.org/spreadsheetml/2006/main"
 
@@ -80,11 +89,12 @@ Public Class PartReperesentation
     ''' </summary>
     Public Sub SaveXmlDocumentToPackagePart()
         If IsXmlDocumentModified AndAlso XmlDocument IsNot Nothing Then
-            While PartReperesentation.Flag = False
+            Dim taken As Boolean = TryTakeFlag()
+            While Not taken
                 System.Threading.Thread.Sleep(1000)
+                taken = TryTakeFlag()
             End While
-            If PartReperesentation.Flag = True Then
-                PartReperesentation.Flag = False
+            If taken Then
                 Try
                     Using packageStream As System.IO.Stream = PackagePart.GetStream(FileMode.Create, FileAccess.Write)
                         XmlDocument.Save(packageStream)
@@ -94,7 +104,9 @@ Public Class PartReperesentation
                 Finally
                     ' Released in Finally so a failed save cannot leave every later save waiting
                     ' forever.
-                    PartReperesentation.Flag = True
+                    SyncLock FlagLock
+                        PartReperesentation.Flag = True
+                    End SyncLock
                 End Try
             End If
         End If
