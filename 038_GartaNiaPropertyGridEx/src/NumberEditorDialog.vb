@@ -219,7 +219,7 @@ Public Class NumberEditorDialog
             End If
         End If
 
-        If _Pattern = "#" & Decimal_Delim Then _Pattern = String.Empty
+        If _Pattern = "####" & Decimal_Delim Then _Pattern = String.Empty
 
         Me.ExampleTextBoxX.Clear()
         If Me.IsDouble Then
