@@ -85,7 +85,7 @@ Public Class ExcelReport
         For j As Integer = 0 To ListView.Columns.Count - 1
           Dim listViewColumn As ColumnHeader = ListView.Columns(j)
           Dim cellText As String = String.Empty
-          Dim valueToWrite As Object = listViewItem.SubItems(j).Text
+          Dim valueToWrite As Object = If(j < listViewItem.SubItems.Count, listViewItem.SubItems(j).Text, Nothing)
 
           If valueToWrite IsNot Nothing AndAlso TypeOf valueToWrite Is Keys Then
             cellText = CType(CInt(valueToWrite), Keys).ToString
