@@ -273,8 +273,11 @@ Namespace Report
             Try
 
                 Dim PDFReport As Aspose.Pdf.Document = GetPdfReport()
-                PDFReport.Save(ReportPath)
-                PDFReport.Dispose()
+                Try
+                    PDFReport.Save(ReportPath)
+                Finally
+                    PDFReport.Dispose()
+                End Try
             Finally
                 ' Image streams must stay open until Save has read them. They are released only
                 ' here, after saving, and also when building or saving throws.
@@ -830,6 +833,7 @@ Namespace Report
                     ImgStream.Dispose()
                 End If
             Next
+            AllImages.Clear()
         End Sub
 
         Private Function GetLogoImageScale() As Single
