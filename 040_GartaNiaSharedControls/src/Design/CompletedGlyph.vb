@@ -7,13 +7,14 @@ Namespace Design
 ''' </summary>
 Friend Class CompletedGlyph
     Inherits DesignerGlyph
+    Private Shared ReadOnly completeImage As Bitmap = My.Resources.complete
     Public Sub New()
     End Sub
 
 
     Public Overrides Function GetBounds(ByVal designer As ActivityDesigner, ByVal activated As Boolean) As Rectangle
         Dim rectangle As Rectangle = Rectangle.Empty
-        If My.Resources.complete IsNot Nothing Then
+        If completeImage IsNot Nothing Then
             Dim glyphSize As Size = WorkflowTheme.CurrentTheme.AmbientTheme.GlyphSize
             ' Centres the glyph on the designer's top-right corner. For example, a 16x16 glyph
             ' with Right 200 and Top 50 is placed at (192, 42).
@@ -25,7 +26,7 @@ Friend Class CompletedGlyph
 
     Protected Overrides Sub OnPaint(ByVal graphics As Graphics, ByVal activated As Boolean, ByVal ambientTheme As AmbientTheme, ByVal designer As ActivityDesigner)
         Dim bmp As Bitmap
-        bmp = My.Resources.complete
+        bmp = completeImage
         ' Pixels of colour (0, 255, 255) are drawn as transparent.
         bmp.MakeTransparent(Color.FromArgb(0, 255, 255))
         If (bmp IsNot Nothing) Then
