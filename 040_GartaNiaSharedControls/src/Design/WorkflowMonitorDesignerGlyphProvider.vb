@@ -85,21 +85,23 @@ Friend Class ExecutingGlyph
 
     Public Overrides Function GetBounds(ByVal designer As ActivityDesigner, ByVal activated As Boolean) As Rectangle
         Dim rectangle As Rectangle = Rectangle.Empty
-        If My.Resources.Executing IsNot Nothing Then
-            Dim glyphSize As Size = WorkflowTheme.CurrentTheme.AmbientTheme.GlyphSize
-            rectangle.Location = New Point(CType((designer.Bounds.Right - (glyphSize.Width / 2)), Integer), CType((designer.Bounds.Top - (glyphSize.Height / 2)), Integer))
-            rectangle.Size = glyphSize
-        End If
+        Using image As Bitmap = My.Resources.Executing
+            If image IsNot Nothing Then
+                Dim glyphSize As Size = WorkflowTheme.CurrentTheme.AmbientTheme.GlyphSize
+                rectangle.Location = New Point(CType((designer.Bounds.Right - (glyphSize.Width / 2)), Integer), CType((designer.Bounds.Top - (glyphSize.Height / 2)), Integer))
+                rectangle.Size = glyphSize
+            End If
+        End Using
         Return rectangle
     End Function
 
     Protected Overrides Sub OnPaint(ByVal graphics As Graphics, ByVal activated As Boolean, ByVal ambientTheme As AmbientTheme, ByVal designer As ActivityDesigner)
-        Dim bmp As Bitmap
-        bmp = My.Resources.Executing
-        bmp.MakeTransparent(Color.FromArgb(0, 255, 255))
-        If (bmp IsNot Nothing) Then
-            graphics.DrawImage(bmp, GetBounds(designer, activated), New Rectangle(Point.Empty, bmp.Size), GraphicsUnit.Pixel)
-        End If
+        Using bmp As Bitmap = My.Resources.Executing
+            bmp.MakeTransparent(Color.FromArgb(0, 255, 255))
+            If (bmp IsNot Nothing) Then
+                graphics.DrawImage(bmp, GetBounds(designer, activated), New Rectangle(Point.Empty, bmp.Size), GraphicsUnit.Pixel)
+            End If
+        End Using
     End Sub
 End Class
 End Namespace
