@@ -252,7 +252,6 @@ Public Class EmailNotificationSelectorForm
     ''' </summary>
     Private Function ValidateAll() As Boolean
         ErrorProvider.Clear()
-        Dim emptyItemList As Boolean
         Dim result As Boolean = True
 
         If PublisherListEditor.PublisherList.Count = 0 Then
@@ -268,7 +267,7 @@ Public Class EmailNotificationSelectorForm
         End If
 
         OkButtonX.Enabled = result
-        Return emptyItemList
+        Return result
     End Function
 
     ''' <summary>
