@@ -39,6 +39,7 @@ Partial Public Class FormWithValidation
                 Me.AfterCustomValidating()
             End If
         End If
+        Return Me.IsValidated
     End Function
 
     Protected Overridable Sub BeforeCustomValidating()
