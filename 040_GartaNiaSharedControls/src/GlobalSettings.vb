@@ -23,11 +23,12 @@ Public Class GlobalSettings
             Try
                 If File.Exists(_FileName) Then
                     Dim serializer As New XmlSerializer(GetType(GlobalSettings))
-                    Dim textReader As New XmlTextReader(_FileName)
-                    ' A file that contains a DTD fails to parse and falls back to defaults.
-                    textReader.DtdProcessing = DtdProcessing.Prohibit
-                    _Instance = CType(serializer.Deserialize(textReader), GlobalSettings)
-                    textReader.Close()
+                    Using textReader As New XmlTextReader(_FileName)
+                        ' A file that contains a DTD fails to parse and falls back to defaults.
+                        textReader.DtdProcessing = DtdProcessing.Prohibit
+                        _Instance = CType(serializer.Deserialize(textReader), GlobalSettings)
+                        textReader.Close()
+                    End Using
                 Else
                     _Instance = New GlobalSettings
                     _Instance.LoadDefaultValues()
