@@ -29,15 +29,30 @@ Class ListViewItemComparer
                                   CType(y, ListViewItem).SubItems(column).Text)
         Else
             Dim returnVal As Integer = 0
-            ' If either text does not parse as an Int32, the pair compares as equal.
-            Try
-                returnVal = _
-                    Convert.ToInt32(CType(x, ListViewItem).SubItems(column).Text).CompareTo(Convert.ToInt32(CType(y, ListViewItem).SubItems(column).Text))
-            Catch
+            ' Texts that do not parse as an Int32 (or missing columns) sort before numbers and compare as equal to each other.
+            Dim xValue As Integer = 0
+            Dim yValue As Integer = 0
+            Dim xIsNumber As Boolean = ReadNumber(x, xValue)
+            Dim yIsNumber As Boolean = ReadNumber(y, yValue)
+            If xIsNumber AndAlso yIsNumber Then
+                returnVal = xValue.CompareTo(yValue)
+            ElseIf xIsNumber Then
+                returnVal = 1
+            ElseIf yIsNumber Then
+                returnVal = -1
+            Else
                 returnVal = 0
-            End Try
+            End If
             Return returnVal
         End If
+    End Function
+
+    Private Function ReadNumber(ByVal item As Object, ByRef value As Integer) As Boolean
+        Dim listItem As ListViewItem = CType(item, ListViewItem)
+        If column < 0 OrElse column >= listItem.SubItems.Count Then
+            Return False
+        End If
+        Return Integer.TryParse(listItem.SubItems(column).Text, value)
     End Function
 
 End Class
