@@ -298,7 +298,7 @@ Partial Public Class MenuLoader
 
     Private Function GetWorkflowPropertiesComboItemList() As GartaNiaObjectList(Of ComboItem)
         Dim comboItems As New GartaNiaObjectList(Of ComboItem)
-        For Each versionProperty As WorkflowVersionProperty In WorkflowVersionProperties
+        For Each versionProperty As WorkflowVersionProperty In If(WorkflowVersionProperties, New GartaNiaObjectList(Of WorkflowVersionProperty))
             Dim propertyItem As New ComboItem()
             propertyItem.BaseFieldType = BaseFieldType.WorkflowProperty
             propertyItem.NameMember = versionProperty.Name
