@@ -8,6 +8,7 @@ Public Class NodePickerBase
 
 #Region "Class variables"
     Private _SelectedNode As NodeBase
+    Private _SelectButtonCaptionSet As Boolean
 #End Region
 
 #Region "Properties"
@@ -25,6 +26,7 @@ Public Class NodePickerBase
         End Get
         Set(ByVal value As String)
             SelectButton.Text = value
+            _SelectButtonCaptionSet = True
         End Set
     End Property
 
@@ -87,9 +89,10 @@ Public Class NodePickerBase
     ''' Renders all button and labels
     ''' </summary>
     Protected Overridable Sub RenderLabels()
-        ' Runs on Load, so any SelectButtonCaption set before then is replaced by "..." unless a
-        ' derived class overrides this.
-        SelectButton.Text = "..."
+        ' Runs on Load; the "..." placeholder is used only when no SelectButtonCaption has been set.
+        If Not _SelectButtonCaptionSet Then
+            SelectButton.Text = "..."
+        End If
     End Sub
 
 
