@@ -47,6 +47,9 @@ Public Class PublisherListEditor
                 ' Nothing clears the current list instead of replacing it. The binding source
                 ' keeps the same list, and _PublisherListInitial is left as it was.
                 PublisherList.Clear()
+                If Not PublisherListBindingSource Is Nothing Then
+                    PublisherListBindingSource.ResetBindings(False)
+                End If
             End If
         End Set
     End Property
@@ -104,6 +107,7 @@ Public Class PublisherListEditor
                 RaiseEvent DataChanged()
             End If
         End If
+        addDoc.Dispose()
     End Sub
     Private Sub RemoveSelectedItem()
 
@@ -124,12 +128,14 @@ Public Class PublisherListEditor
             addDoc.FormText = AddEditDialogHeader
             addDoc.PublisherName = PublisherName
             addDoc.PublisherSelectorMode = PublisherSelectorMode
-            addDoc.ShowDialog()
-            addDoc.DocumentPublisherInformation.SetDisplayName(GetDisplayName(addDoc.DocumentPublisherInformation))
-            ' The list itself did not change, so no list notification fires. The grid is repainted
-            ' to show the new display name.
-            PublisherListDataGridViewX.Refresh()
-            RaiseEvent DataChanged()
+            If addDoc.ShowDialog = Windows.Forms.DialogResult.OK Then
+                addDoc.DocumentPublisherInformation.SetDisplayName(GetDisplayName(addDoc.DocumentPublisherInformation))
+                ' The list itself did not change, so no list notification fires. The grid is repainted
+                ' to show the new display name.
+                PublisherListDataGridViewX.Refresh()
+                RaiseEvent DataChanged()
+            End If
+            addDoc.Dispose()
         End If
     End Sub
     Private Sub LoadLabels()
