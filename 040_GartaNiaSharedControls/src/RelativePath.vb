@@ -303,11 +303,11 @@ Public Class RelativePath
 	''' <returns>Next available index</returns>
 	''' <remarks></remarks>
 	Private Function GetNextIndex() As Integer
-		' An empty list yields 0. Otherwise this returns the largest ItemIndex present. For
-		' example, indexes 1, 3 and 2 give 3.
+		' An empty list yields 0. Otherwise this returns one more than the largest ItemIndex
+		' present. For example, indexes 1, 3 and 2 give 4.
 		Dim Index As Integer = 0
 		For i As Integer = 0 To Me.PathItemList.Count - 1
-			Index = Math.Max(Index, Me.PathItemList(i).ItemIndex)
+			Index = Math.Max(Index, Me.PathItemList(i).ItemIndex + 1)
 		Next
 
 		Return Index
@@ -392,6 +392,7 @@ Public Class RelativePath
 		' Resetting the id to 0 makes a later SetSelectedNode call return early.
 		Me.RootRecordId = 0
 		Me.RootNodeType = 0
+		Me.SelectedNode = Nothing
 		Me.RootPathTextBoxX.Text = String.Empty
 		Me.LevelNumericUpDown.Enabled = True
 	End Sub
