@@ -32,7 +32,7 @@ Public Class TrackingDBFunctions
             queryOptions.StatusMinDateTime = filter.FromDate.ToUniversalTime()
             ' Extends the upper bound to the last second of ToDate's day. For example, a ToDate at
             ' 00:00:00 becomes 23:59:59 of that day.
-            queryOptions.StatusMaxDateTime = filter.ToDate.AddDays(+1).AddSeconds(-1)
+            queryOptions.StatusMaxDateTime = filter.ToDate.AddDays(+1).AddSeconds(-1).ToUniversalTime()
 
             workflowList.Clear()
 
@@ -191,7 +191,7 @@ Public Class TrackingDBFunctions
         Dim connection As New SqlConnection(ChangeableSettings.GetInstance.TrackingDBConnectionString)
         Dim command As New SqlCommand("DeleteWorkflowInstance", connection)
 
-        command.Parameters.Add("@WorkflowInstanceInternalId", SqlDbType.Int).Value =
+        command.Parameters.Add("@WorkflowInstanceInternalId", SqlDbType.BigInt).Value =
             workflowInstanceInternalId
 
         command.CommandType = CommandType.StoredProcedure
