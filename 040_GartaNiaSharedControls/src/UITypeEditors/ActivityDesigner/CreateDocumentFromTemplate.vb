@@ -262,13 +262,14 @@ Public Class CreateDocumentFromTemplate
     End Sub
 
     Private Sub DocumentTemplateButton_Click(sender As Object, e As System.EventArgs) Handles DocumentTemplateButton.Click
-        Dim form As New FileType.AddFavouriteTemplateForm
-        ' Only the first template of the selection is used. Validating again updates the error
-        ' mark on the button.
-        If form.ShowDialog() = DialogResult.OK AndAlso form.Template IsNot Nothing Then
-            DocumentTemplate = form.Template.Item(0)
-            FieldControls_Validating()
-        End If
+        Using form As New FileType.AddFavouriteTemplateForm
+            ' Only the first template of the selection is used. Validating again updates the error
+            ' mark on the button.
+            If form.ShowDialog() = DialogResult.OK AndAlso form.Template IsNot Nothing Then
+                DocumentTemplate = form.Template.Item(0)
+                FieldControls_Validating()
+            End If
+        End Using
     End Sub
 
     Private Sub CreateDocumentFromTemplate_FormClosed(ByVal sender As Object, ByVal e As FormClosedEventArgs) Handles Me.FormClosed
