@@ -182,7 +182,9 @@ Public Class ExecuteWebRequest
         For Each thisHeader In PropertyPathList
             ' Mappings are written even when "No parsing" is chosen, because disabling the grid
             ' does not clear the list.
-            ActivityData.PropertyPaths.Add(thisHeader.Key, thisHeader.Value)
+            If Not ActivityData.PropertyPaths.ContainsKey(thisHeader.Key) Then
+                ActivityData.PropertyPaths.Add(thisHeader.Key, thisHeader.Value)
+            End If
         Next
     End Sub
 
