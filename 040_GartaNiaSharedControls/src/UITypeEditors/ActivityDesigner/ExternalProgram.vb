@@ -149,6 +149,7 @@ Public Class ExternalProgram
             ExternalExecutionList.Add(externalExecutionItem)
             BindingSource.ResetBindings(False)
         End If
+        form.Dispose()
     End Sub
 
     Private Sub ButtonItemAdd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AddButtonItem.Click
@@ -169,6 +170,7 @@ Public Class ExternalProgram
                 ExternalExecutionList.Insert(index, form.ExecutionItem)
                 BindingSource.ResetBindings(False)
             End If
+            form.Dispose()
         End If
     End Sub
 
