@@ -66,7 +66,7 @@ Public Class ExternalPublish
                 IsValid = False
             End If
 
-            If Not Fundamentals.Model.ExternalPublish.ExternalPublishSite.ValidateTargetSiteUrl(TargetSiteUrlTextBox.Text, Fundamentals.Model.ExternalPublish.ExternalPublishSiteType.GartaNia) Then
+            If Not Fundamentals.Model.ExternalPublish.ExternalPublishSite.ValidateTargetSiteUrl(TargetSiteUrlTextBox.Text, Data.ExternalPublishSiteType) Then
                 Me.ErrorProvider.SetError(TargetSiteUrlTextBox, Fundamentals.Label.GetLabel("@ExternalPublish_InvalidTargetURL"))
                 IsValid = False
             End If
@@ -246,7 +246,7 @@ Public Class ExternalPublish
         If ExternalPublishSiteComboBox.SelectedIndex >= 1 Then
             Return DirectCast(ExternalPublishSiteComboBox.DataSource, List(Of Fundamentals.Model.ExternalPublish.ExternalPublishSite))(ExternalPublishSiteComboBox.SelectedIndex)
         Else
-            If Not Fundamentals.Model.ExternalPublish.ExternalPublishSite.ValidateTargetSiteUrl(TargetSiteUrlTextBox.Text, Fundamentals.Model.ExternalPublish.ExternalPublishSiteType.GartaNia) Then
+            If Not Fundamentals.Model.ExternalPublish.ExternalPublishSite.ValidateTargetSiteUrl(TargetSiteUrlTextBox.Text, Data.ExternalPublishSiteType) Then
                 Dim parentForm As Form = ControlsHelper.GetParentForm(Me)
                 Client.Common.MyApplication.MsgBox(Fundamentals.Label.GetLabel("@ExternalPublish_ValidSiteMustBeSpecified"), MsgBoxStyle.Exclamation, Fundamentals.Label.GetLabel("@general_gartania"), parentForm, "")
                 Return Nothing
@@ -288,14 +288,15 @@ Public Class ExternalPublish
     Private Sub AbsolutePathLookUpButton_Click(sender As Object, e As System.EventArgs) Handles AbsolutePathLookUpButton.Click
         Dim site As Fundamentals.Model.ExternalPublish.ExternalPublishSite = ComposeExternalPublishSite()
         If site IsNot Nothing Then
-            Dim Form As New Client.UserInterface.Forms.ExternalPublish.ExternalPublish(site, True)
+            Using Form As New Client.UserInterface.Forms.ExternalPublish.ExternalPublish(site, True)
 
-            ' The path is only replaced when the browser returns OK with a node chosen; cancelling
-            ' keeps the old path.
-            If Form.ShowDialog = System.Windows.Forms.DialogResult.OK AndAlso Form.SelectedNode IsNot Nothing Then
-                AbsolutePathTextBox.Text = Form.SelectedNodePath
-                ValidateAll(False)
-            End If
+                ' The path is only replaced when the browser returns OK with a node chosen; cancelling
+                ' keeps the old path.
+                If Form.ShowDialog = System.Windows.Forms.DialogResult.OK AndAlso Form.SelectedNode IsNot Nothing Then
+                    AbsolutePathTextBox.Text = Form.SelectedNodePath
+                    ValidateAll(False)
+                End If
+            End Using
         End If
     End Sub
 
