@@ -63,10 +63,9 @@ Public Class MoveArchiveCabinetForm
     End Sub
 
     ''' <summary>
-    ''' Re-checks on every change of the item to move. No change event of the target selector is
-    ''' handled here.
+    ''' Re-checks on every change of the item to move or of the target location.
     ''' </summary>
-    Private Sub FieldControls_Validating() Handles ItemToMoveSelector.ValueChanged
+    Private Sub FieldControls_Validating() Handles ItemToMoveSelector.ValueChanged, TargetLocationSelector.ValueChanged
         ValidateAll(False)
     End Sub
     Private Sub LoadFieldsFromActivity()
