@@ -142,7 +142,11 @@ Public Class StartWorkflow
 
         TargetWorkflowTableId = DirectCast(Me.ComboBoxExTarget.SelectedItem, ComboBoxItem(Of Enums.TableId)).Value
 
+        ' Binding the new list briefly selects its first workflow, which is no real selection.
+        Dim suspended As Boolean = Me._SuspendChangeWorkflowId
+        Me._SuspendChangeWorkflowId = True
         FillWorflowCombo()
+        Me._SuspendChangeWorkflowId = suspended
     End Sub
 
     Private Sub ComboBoxExWorkflows_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBoxExWorkflows.SelectedValueChanged
