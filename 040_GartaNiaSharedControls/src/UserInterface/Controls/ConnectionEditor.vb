@@ -7,22 +7,23 @@ Public Class ConnectionEditor
     Public Event ValueChanged()
 
     Private Sub SQLButtonItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SQLButtonItem.Click
-        Dim SQLConnectionForm As New SQLConnectionForm
-        Dim ConnectionUIControl As New Microsoft.Data.ConnectionUI.SqlConnectionUIControl
-        Dim ConnectionProperties As New Microsoft.Data.ConnectionUI.SqlFileConnectionProperties
-        ConnectionUIControl.Initialize(ConnectionProperties)
-        ConnectionUIControl.LoadProperties()
-        ConnectionUIControl.Parent = Me
-        SQLConnectionForm.Controls.Add(ConnectionUIControl)
-        ' The form's client area is the control's minimum size plus 10 pixels wide and 35 high.
-        SQLConnectionForm.ClientSize = System.Drawing.Size.Add(ConnectionUIControl.MinimumSize, New System.Drawing.Size(10, 35))
-        ' ODBC and OLE DB strings are not passed to the SQL dialog, so it starts from its own
-        ' defaults for them.
-        If Not IsODBSConnection(ConnectionTextBoxX.Text) AndAlso Not IsOleDbConnection(ConnectionTextBoxX.Text) Then SQLConnectionForm.ConnectionString = ConnectionTextBoxX.Text
-        If SQLConnectionForm.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-            ConnectionTextBoxX.Text = SQLConnectionForm.ConnectionString
-            RaiseEvent ValueChanged()
-        End If
+        Using SQLConnectionForm As New SQLConnectionForm
+            Dim ConnectionUIControl As New Microsoft.Data.ConnectionUI.SqlConnectionUIControl
+            Dim ConnectionProperties As New Microsoft.Data.ConnectionUI.SqlFileConnectionProperties
+            ConnectionUIControl.Initialize(ConnectionProperties)
+            ConnectionUIControl.LoadProperties()
+            ConnectionUIControl.Parent = Me
+            SQLConnectionForm.Controls.Add(ConnectionUIControl)
+            ' The form's client area is the control's minimum size plus 10 pixels wide and 35 high.
+            SQLConnectionForm.ClientSize = System.Drawing.Size.Add(ConnectionUIControl.MinimumSize, New System.Drawing.Size(10, 35))
+            ' ODBC and OLE DB strings are not passed to the SQL dialog, so it starts from its own
+            ' defaults for them.
+            If Not IsODBSConnection(ConnectionTextBoxX.Text) AndAlso Not IsOleDbConnection(ConnectionTextBoxX.Text) Then SQLConnectionForm.ConnectionString = ConnectionTextBoxX.Text
+            If SQLConnectionForm.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+                ConnectionTextBoxX.Text = SQLConnectionForm.ConnectionString
+                RaiseEvent ValueChanged()
+            End If
+        End Using
     End Sub
 
     ''' <summary> Start OleDb connectionStringEditor. </summary>
