@@ -60,7 +60,7 @@ Public Class PublisherSelector
     Private _IsPublisherSelectorModeSet As Boolean = False
     Public ErrorMessage As String = Nothing
     ''' <summary>
-    ''' The constructor copies this value to UserGroupControl. The setter only stores it.
+    ''' The constructor and the setter copy this value to UserGroupControl.
     ''' </summary>
     Private _TypeOpenParentForm As OpenFormMode = CType(128, OpenFormMode)
     ''' <summary>Initializes a new instance of the <see cref="PublisherSelector"/> class.</summary>
@@ -329,6 +329,7 @@ Public Class PublisherSelector
         End Get
         Set(value As OpenFormMode)
             _TypeOpenParentForm = value
+            UserGroupControl.TypeOpenParentForm = value
         End Set
     End Property
 
