@@ -320,7 +320,9 @@ Namespace UserInterface.Controls
             ' A provider assigned from outside is disposed here as well, so this control owns
             ' whatever it holds.
             If Not _ErrorProvider Is Nothing Then
-                If Not _ErrorProvider.Icon Is Nothing Then _ErrorProvider.Icon.Dispose()
+                Using lDefaultProvider As New System.Windows.Forms.ErrorProvider
+                    If Not _ErrorProvider.Icon Is Nothing AndAlso Not _ErrorProvider.Icon Is lDefaultProvider.Icon Then _ErrorProvider.Icon.Dispose()
+                End Using
 
                 _ErrorProvider.Clear()
                 _ErrorProvider.Dispose()
