@@ -243,7 +243,9 @@ Namespace UserInterface.Controls
          Me.DisabledBackColor = Nothing
          If _ErrorProvider IsNot Nothing Then
             If _ErrorProvider.Icon IsNot Nothing Then
-               _ErrorProvider.Icon.Dispose()
+               Using defaultProvider As New ErrorProvider
+                  If _ErrorProvider.Icon IsNot defaultProvider.Icon Then _ErrorProvider.Icon.Dispose()
+               End Using
             End If
             _ErrorProvider.Clear()
             _ErrorProvider.Dispose()
