@@ -83,6 +83,7 @@ Public Class TaggedTextEditor
 
         ' Add any initialization after the InitializeComponent() call.
         TaggedTextBoxX.ContextMenuStrip = TaggedContextMenu
+        AddHandler TaggedContextMenu.Opening, Sub(s, ev) WindowsCursorPosition = Cursor.Position
 
         TaggedTextBoxX.DataBindings.DefaultDataSourceUpdateMode = DataSourceUpdateMode.OnPropertyChanged
         ' The Text binding points at this control's own TaggedText, and OnPropertyChanged updates
