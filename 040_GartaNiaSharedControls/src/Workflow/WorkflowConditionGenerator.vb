@@ -443,14 +443,14 @@ Public Partial Class WorkflowConditionGenerator
         Me.MoveUpButtonItem.Text = Fundamentals.Label.GetLabel("@General_MoveUp")
         Me.MoveDownButtonItem.Text = Fundamentals.Label.GetLabel("@General_MoveDown")
         Me.GroupButtonItem.Text = Fundamentals.Label.GetLabel("@General_Group")
-        Me.UngroupButtonItem.Text = Fundamentals.Label.GetLabel("@Generla_Ungroup")
+        Me.UngroupButtonItem.Text = Fundamentals.Label.GetLabel("@General_Ungroup")
 
         Me.AddButtonItem.Tooltip = Fundamentals.Label.GetLabel("@General_Add")
         Me.DeleteButtonItem.Tooltip = Fundamentals.Label.GetLabel("@General_Delete")
         Me.MoveUpButtonItem.Tooltip = Fundamentals.Label.GetLabel("@General_MoveUp")
         Me.MoveDownButtonItem.Tooltip = Fundamentals.Label.GetLabel("@General_MoveDown")
         Me.GroupButtonItem.Tooltip = Fundamentals.Label.GetLabel("@General_Group")
-        Me.UngroupButtonItem.Tooltip = Fundamentals.Label.GetLabel("@Generla_Ungroup")
+        Me.UngroupButtonItem.Tooltip = Fundamentals.Label.GetLabel("@General_Ungroup")
 
         Me.PreviewLabel.Text = Fundamentals.Label.GetLabel("@scan_preview") & ":"
         Me.PreviewLabel.Text = Fundamentals.Label.GetLabel("@scan_preview")
@@ -1675,7 +1675,7 @@ Public Partial Class WorkflowConditionGenerator
             currentElement.SetAttribute("conditionCell", CStr(row.Cells(Me.ValueGridColumn.Index).Value))
         ElseIf TypeOf row.Cells(Me.ValueGridColumn.Index).Value Is Double Then
             currentElement.SetAttribute("conditionCellType", GetType(Double).FullName)
-            currentElement.SetAttribute("conditionCell", CStr(row.Cells(Me.ValueGridColumn.Index).Value))
+            currentElement.SetAttribute("conditionCell", CDbl(row.Cells(Me.ValueGridColumn.Index).Value).ToString("R", Globalization.CultureInfo.InvariantCulture))
         End If
 
         ' An empty link is stored as 0.
@@ -1733,7 +1733,11 @@ Public Partial Class WorkflowConditionGenerator
             row.Cells("ConditionColumn").Value = CInt(currentElement.Attributes("conditionCell").Value)
 
         ElseIf conditionCellType = GetType(Double).FullName Then
-            row.Cells("ConditionColumn").Value = CDbl(currentElement.Attributes("conditionCell").Value)
+            Dim doubleValue As Double
+            If Not Double.TryParse(currentElement.Attributes("conditionCell").Value, Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, doubleValue) Then
+                doubleValue = CDbl(currentElement.Attributes("conditionCell").Value)
+            End If
+            row.Cells("ConditionColumn").Value = doubleValue
 
         End If
 
