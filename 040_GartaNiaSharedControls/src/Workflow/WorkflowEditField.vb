@@ -334,6 +334,7 @@ Public Class WorkflowEditField
                     StartUpFormTextBox.Text = GartaNia.Fundamentals.Label.GetLabel(Me.StartUpForm.Label, My.Application.Provider)
                 End If
             End If
+            formSelectionList.Dispose()
         End If
 
         Me.ValidateAll(False)
@@ -358,6 +359,7 @@ Public Class WorkflowEditField
                                                  isWriteable:=True)
 
         permissionListForm.ShowDialog()
+        permissionListForm.Dispose()
 
     End Sub
 
