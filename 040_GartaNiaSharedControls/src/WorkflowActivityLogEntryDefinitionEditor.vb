@@ -27,14 +27,15 @@ Public Class WorkflowActivityLogEntryDefinitionEditor
 
     Public Shared Function EditLogEntryDefinition(tableId As TableId, logEntryDefinition As WorkflowActivityLogEntryDefinition,
                                                   workflowVersion As WorkflowVersion, trackingCreatedDocumentsEnabled As Boolean) As DialogResult
-        Dim form As New WorkflowActivityLogEntryDefinitionEditor
+        Using form As New WorkflowActivityLogEntryDefinitionEditor
 
 
-        form.TableId = tableId
-        form.LogEntryDefinition = logEntryDefinition
-        form.WorkflowVersion = workflowVersion
-        form.TrackingCreatedDocumentsEnabled = trackingCreatedDocumentsEnabled
-        Return form.ShowDialog()
+            form.TableId = tableId
+            form.LogEntryDefinition = logEntryDefinition
+            form.WorkflowVersion = workflowVersion
+            form.TrackingCreatedDocumentsEnabled = trackingCreatedDocumentsEnabled
+            Return form.ShowDialog()
+        End Using
 
     End Function
     ''' <summary>
@@ -43,13 +44,14 @@ Public Class WorkflowActivityLogEntryDefinitionEditor
     ''' </summary>
     Public Shared Function EditLogEntryDefinition(tableId As TableId, logEntryDefinition As WorkflowActivityLogEntryDefinition,
                                                   workflowVersion As WorkflowVersion) As DialogResult
-        Dim form As New WorkflowActivityLogEntryDefinitionEditor
+        Using form As New WorkflowActivityLogEntryDefinitionEditor
 
 
-        form.TableId = tableId
-        form.LogEntryDefinition = logEntryDefinition
-        form.WorkflowVersion = workflowVersion
-        Return form.ShowDialog()
+            form.TableId = tableId
+            form.LogEntryDefinition = logEntryDefinition
+            form.WorkflowVersion = workflowVersion
+            Return form.ShowDialog()
+        End Using
 
     End Function
 
