@@ -71,6 +71,10 @@ Public Class WorkflowEmailDocumentListEditor
                 End If
             Else
                 WorkflowEmailDocumentList.Clear()
+
+                If DocumentListBindingSource IsNot Nothing Then
+                    DocumentListBindingSource.ResetBindings(False)
+                End If
             End If
         End Set
     End Property
@@ -114,6 +118,8 @@ Public Class WorkflowEmailDocumentListEditor
 
             RaiseEvent DataChanged()
         End If
+
+        dlg.Dispose()
     End Sub
 
     Private Sub RemoveSelectedItem()
@@ -140,6 +146,8 @@ Public Class WorkflowEmailDocumentListEditor
 
                 RaiseEvent DataChanged()
             End If
+
+            dlg.Dispose()
         End If
     End Sub
 
