@@ -71,7 +71,7 @@ Public Class CommonMethods
     Public Shared ReadOnly Property TotalCountAPICalls As Long
         Get
             SyncLock SerializerSettings
-                Dim count As Long = _TotalCountAPICalls
+                Dim count As Long = Threading.Interlocked.Read(_TotalCountAPICalls)
                 Return count
             End SyncLock
         End Get
@@ -92,7 +92,7 @@ Public Class CommonMethods
             result = String.Empty
         End Try
         Try
-            _TotalCountAPICalls += 1
+            Threading.Interlocked.Increment(_TotalCountAPICalls)
         Catch ex As Exception
         End Try
         Return result
@@ -111,7 +111,7 @@ Public Class CommonMethods
                 End If
             End If
         Catch
-            InstallationId = CInt(String.Empty)
+            InstallationId = 0
         End Try
         Return CStr(InstallationId)
     End Function
@@ -289,6 +289,7 @@ Public Class CommonMethods
             Dim message As String = Nothing
             If ex.Response IsNot Nothing AndAlso TypeOf ex.Response Is HttpWebResponse Then
                 Dim httpResponse As HttpWebResponse = TryCast(ex.Response, HttpWebResponse)
+                response = httpResponse
                 Dim statusCode As HttpStatusCode
                 If httpResponse IsNot Nothing Then
                     statusCode = httpResponse.StatusCode
@@ -336,7 +337,7 @@ Public Class CommonMethods
             ' only non-web failures such as an invalid URL.
             Throw New GartaNia.Fundamentals.Exceptions.SigningApiException(ex.Message, ex, ErrorCodeType.APIErrorWebException)
         Finally
-            ' On the error path response is still Nothing, so only a successful response is closed
+            ' Closes a successful response, or an HTTP error response taken from the WebException,
             ' here.
             If response IsNot Nothing Then
                 response.Close()
