@@ -115,9 +115,9 @@ Public Class EnvelopeDocumenContent
 
                 Try
                     Dim attempt As Integer = 0
-                    ' A Guid.Empty result uses up an attempt without an exception. An
-                    ' exception on the third attempt is rethrown, which stops the upload, so
-                    ' the remaining chunks are not sent.
+                    ' A Guid.Empty result uses up an attempt, and a third one raises an
+                    ' exception. An exception on the third attempt is rethrown, which stops
+                    ' the upload, so the remaining chunks are not sent.
                     While attempt < 3
                         Try
                             Dim createResult = CreateEnvelopeDocumentContent(envelopeDocumentContent)
@@ -125,6 +125,9 @@ Public Class EnvelopeDocumenContent
                                 Exit While
                             End If
                             attempt = attempt + 1
+                            If attempt >= 3 Then
+                                Throw New InvalidOperationException("The document content chunk was not stored.")
+                            End If
                         Catch ex As Exception
                             attempt = attempt + 1
                             If attempt >= 3 Then
