@@ -147,8 +147,8 @@ Public Class EnvelopeDocument
             envelopeDocument.DocumentTitle = envelopeDocumentEntity.Name
             ' A missing PageCount becomes 0 pages.
             envelopeDocument.NumberOfPages = If(envelopeDocumentEntity.PageCount.HasValue, envelopeDocumentEntity.PageCount, 0).Value
-            If envelopeDocument.Sort > 0 Then
-                envelopeDocument.Sort = envelopeDocument.Sort
+            If envelopeDocumentEntity.Sort > 0 Then
+                envelopeDocument.Sort = envelopeDocumentEntity.Sort
             End If
         End If
     End Sub
