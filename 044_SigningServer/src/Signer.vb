@@ -283,14 +283,16 @@ Public Class Signer
     signerEntity.MessageBody = signer.MessageBody
 
     ' SignerMobilePhone carries the ID for ID validations: Cpr and Ean go to CPR, Cvr goes to CVR.
-    ' MobilePhone was already set from it above in every case.
+    ' MobilePhone was set from it above; for Cpr and Ean it takes PhoneNumber instead.
     Select Case signer.Validation
       Case SecurityLevelType.Cpr
         signerEntity.CPR = signer.SignerMobilePhone
+        signerEntity.MobilePhone = signer.PhoneNumber
       Case SecurityLevelType.Cvr
         signerEntity.CVR = signer.SignerMobilePhone
       Case SecurityLevelType.Ean
         signerEntity.CPR = signer.SignerMobilePhone
+        signerEntity.MobilePhone = signer.PhoneNumber
       Case Else
         signerEntity.MobilePhone = signer.SignerMobilePhone
     End Select
