@@ -56,9 +56,9 @@ Public Class SigningLogEntry
     ElseIf x.ActionDate.HasValue And y.ActionDate.HasValue Then
       ' If "6 - Closed" entry is in one of objects, it is assumed that this object is greater (its ower time is greater),
       ' because they're on the same time, but is displayed as second last (before "7 - Completed").
-      If x.Type = ActivityType.Closed Then
+      If x.Type = ActivityType.Closed And y.Type <> ActivityType.Closed Then
         Return 1
-      ElseIf y.Type = ActivityType.Closed Then
+      ElseIf y.Type = ActivityType.Closed And x.Type <> ActivityType.Closed Then
         Return -1
       End If
       ' Otherwise the entries are ordered by ActionDate ascending.
