@@ -72,6 +72,7 @@ Partial Public Class Engine
                         Thread.CurrentThread.CurrentCulture = oCulture
 
                         If oXlsApp.ActiveWorkbook Is Nothing Then
+                            Thread.CurrentThread.CurrentCulture = oCultureOld
                             Common.MyApplication.MsgBox_OldStyle(GetLabel("@SKI_OpenWorkbookBeforeSave"), MsgBoxStyle.OkOnly, Nothing)
                             Return
                         End If
@@ -274,9 +275,9 @@ Partial Public Class Engine
                         ' document object.
                         strSourcePath = GetPathForDocument(path, oProjApp.ActiveProject.Name, path, Nothing, deleteSource, 0)
                         ' The source path must carry the .mpp extension to match checkout
-                        ' paths, for example "C:\x\Plan" becomes "C:\x\Plan.mpp". The test is
-                        ' case-sensitive, so ".MPP" still gets ".mpp" appended.
-                        If Not strSourcePath.EndsWith(".mpp") Then
+                        ' paths, for example "C:\x\Plan" becomes "C:\x\Plan.mpp". The test
+                        ' ignores case, so ".MPP" gets no second extension.
+                        If Not strSourcePath.EndsWith(".mpp", StringComparison.OrdinalIgnoreCase) Then
                             strSourcePath = strSourcePath + ".mpp"
                         End If
 
