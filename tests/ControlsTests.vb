@@ -18,6 +18,32 @@ Public Class ControlsTests
     End Sub
 
     <Fact>
+    Public Sub RtfEditorKeepsALongDocumentOfManyFormatChangesThroughHtml()
+        Using form As New Form(), editor As New RtfHtmlTextEditor.RtfHtmlTextEditorControl With {.Dock = DockStyle.Fill}
+            form.Controls.Add(editor)
+            form.Show() : Application.DoEvents()
+            editor.Rtf = "{\rtf1\ansi " & String.Concat(Enumerable.Repeat("{\b bold} plain ", 300)) & "end}"
+            Dim html = editor.Html
+            editor.SimpleText = ""
+            editor.Html = html
+            Assert.EndsWith("bold plain end", editor.SimpleText.TrimEnd())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RtfEditorKeepsBackslashesBracesAndAngleBracketsThroughHtml()
+        Using form As New Form(), editor As New RtfHtmlTextEditor.RtfHtmlTextEditorControl With {.Dock = DockStyle.Fill}
+            form.Controls.Add(editor)
+            form.Show() : Application.DoEvents()
+            editor.SimpleText = "Saved in C:\par\b {draft} when a <b> 1"
+            Dim html = editor.Html
+            editor.SimpleText = ""
+            editor.Html = html
+            Assert.StartsWith("Saved in C:\par\b {draft} when a <b> 1", editor.SimpleText)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub QueryEditorColoursTagsAndCompletesThem()
         Using form As New Form(), editor As New HighlightTextEditor.QueryEditor With {.Dock = DockStyle.Fill, .TempFolderPath = IO.Path.Combine(IO.Path.GetTempPath(), "qe")}
             form.Controls.Add(editor)
