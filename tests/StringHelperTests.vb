@@ -12,6 +12,12 @@ Public Class StringHelperTests
     End Sub
 
     <Fact>
+    Public Sub RtfFromAWriterLeavesOutItsFontTableAndRawLineBreaks()
+        Dim rtf = "{\rtf1\ansi{\fonttbl{\f0 Arial;}}{\colortbl;\red0\green0\blue0;}" & vbCrLf & "\f0 Hello\par" & vbCrLf & "World}"
+        Assert.Equal("Hello" & Environment.NewLine & "World", Text.GetPlainTextFromRtf(rtf))
+    End Sub
+
+    <Fact>
     Public Sub RtfBecomesOneHtmlParagraphPerLine()
         Dim html = Text.GetHtmlFromRtf("{\rtf1 a<b\par c\tab d}")
         Assert.Equal("<p>a&lt;b</p><p>c&emsp;d</p>", html)
