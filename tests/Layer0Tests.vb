@@ -58,6 +58,17 @@ Public Class Layer0Tests
     End Sub
 
     <Fact>
+    Public Sub CprReplyWithoutANameStampTakesTheAddressStamp()
+        Dim reply = "<root><Gctp><System><Kvit r=""Ok"" t=""""/>" &
+            "<Service r=""NAVNE3""><CprData><Rolle><Field r=""CNVN_FORNVN"" v=""Anne""/></Rolle></CprData></Service>" &
+            "<Service r=""ADRESSE3""><CprData><Rolle><Field r=""ADRTS"" v=""20210203040506000000""/></Rolle></CprData></Service>" &
+            "</System></Gctp></root>"
+        Dim contact = CPRMethod.LoadContactByCPR(ServeRegister(reply), "user", "pw", "0101011234")
+        Assert.Equal("Anne", contact.FirstName)
+        Assert.Equal(New DateTime(2021, 2, 3, 4, 5, 6), contact.ModificationDate)
+    End Sub
+
+    <Fact>
     Public Sub CprRejectionSurfacesWithPrefix()
         Dim url = ServeRegister("<root><Gctp><Kvit r=""Fejl"" t=""Adgang nægtet""/></Gctp></root>")
         Dim ex = Assert.Throws(Of Exception)(Function() CPRMethod.LoadContactByCPR(url, "user", "pw", "0101011234"))
