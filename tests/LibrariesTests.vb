@@ -106,6 +106,13 @@ Public Class LibrariesTests
     End Sub
 
     <Fact>
+    Public Sub AWidePictureShrinksToA96BoxInProportion()
+        Using picture As New Bitmap(200, 100), resized = GartaNia.ImageHelperFunctions.Image.ResizeImage(picture)
+            Assert.Equal(New Size(96, 48), resized.Size)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub OfflineMarksAndDayCountsFollowTheirRules()
         Assert.True(GartaNia.Functions.Offline.CanMarkOffline(GartaNia.Fundamentals.Enums.OfflineState.Offline))
         Assert.False(GartaNia.Functions.Offline.CanUnmarkOffline(GartaNia.Fundamentals.Enums.OfflineState.Offline))
