@@ -120,4 +120,21 @@ Public Class LibrariesTests
         Assert.Equal(2, GartaNia.Functions.DateTimeHelper.DaysBetween(#2026-01-03 12:00#, #2026-01-02#))
     End Sub
 
+    ''' <summary>A recurring meeting with one moved occurrence: the first event's HTML description ends at its own busy status.</summary>
+    <Fact>
+    Public Sub MeetingBodyEndsWithItsHtmlDescription()
+        Dim ics = TempFile(".ics")
+        File.WriteAllText(ics, String.Join(vbCrLf,
+            "BEGIN:VCALENDAR", "VERSION:2.0", "METHOD:REQUEST",
+            "BEGIN:VEVENT", "DESCRIPTION:Agenda\n", "DTEND;TZID=""Romance Standard Time"":20260105T110000",
+            "SUMMARY;LANGUAGE=da:Weekly meeting", "TRANSP:OPAQUE",
+            "X-ALT-DESC;FMTTYPE=text/html:<html><body><p>Agenda</p></body></html>", "X-MICROSOFT-CDO-BUSYSTATUS:BUSY", "END:VEVENT",
+            "BEGIN:VEVENT", "DESCRIPTION:Moved\n", "DTEND;TZID=""Romance Standard Time"":20260112T120000",
+            "SUMMARY;LANGUAGE=da:Weekly meeting", "TRANSP:OPAQUE",
+            "X-ALT-DESC;FMTTYPE=text/html:<html><body><p>Moved</p></body></html>", "X-MICROSOFT-CDO-BUSYSTATUS:BUSY", "END:VEVENT",
+            "END:VCALENDAR"))
+        Dim meeting As New GartaNia.Functions.IcsFile(ics)
+        Assert.Equal("Agenda", meeting.Body.Trim())
+    End Sub
+
 End Class
