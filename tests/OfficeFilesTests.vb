@@ -61,6 +61,45 @@ Public Class OfficeFilesTests
     End Sub
 
     ''' <summary>
+    ''' 037: a sheet whose A1 is named Items and whose A2 holds 9 takes a grid of two rows below A1,
+    ''' then a second merge of Items; gives the values of column A after it.
+    ''' </summary>
+    Private Shared Function ColumnAAfterTwoGridMerges(secondValue As String) As String()
+        Dim xlsxPath = TempFile(".xlsx")
+        Dim cell = Function(reference As String, value As String) New DocumentFormat.OpenXml.Spreadsheet.Row(New DocumentFormat.OpenXml.Spreadsheet.Cell With {
+            .CellReference = reference, .CellValue = New DocumentFormat.OpenXml.Spreadsheet.CellValue(value)}) With {.RowIndex = CUInt(reference.Substring(1))}
+        Using workbook = SpreadsheetDocument.Create(xlsxPath, DocumentFormat.OpenXml.SpreadsheetDocumentType.Workbook)
+            Dim workbookPart = workbook.AddWorkbookPart()
+            Dim sheetPart = workbookPart.AddNewPart(Of WorksheetPart)()
+            sheetPart.Worksheet = New DocumentFormat.OpenXml.Spreadsheet.Worksheet(New DocumentFormat.OpenXml.Spreadsheet.SheetData(cell("A1", "1"), cell("A2", "9")))
+            workbookPart.Workbook = New DocumentFormat.OpenXml.Spreadsheet.Workbook(
+                New DocumentFormat.OpenXml.Spreadsheet.Sheets(New DocumentFormat.OpenXml.Spreadsheet.Sheet With {.Name = "Sheet1", .SheetId = 1UI, .Id = workbookPart.GetIdOfPart(sheetPart)}),
+                New DocumentFormat.OpenXml.Spreadsheet.DefinedNames(New DocumentFormat.OpenXml.Spreadsheet.DefinedName("Sheet1!$A$1") With {.Name = "Items"}))
+        End Using
+        For Each value In {"<grid><row><c>Pen</c></row><row><c>Ink</c></row></grid>", secondValue}
+            Call New GartaNia.Office2007merge.XlsxDocument(xlsxPath, New GartaNia.Fundamentals.OpenXmlPropertySet With {
+                .PerformMerge = True, .MergeNames = {"Items"}, .MergeValues = {value},
+                .MergeValueTypes = {GartaNia.Fundamentals.Enums.MergeValueType.SimpleGridElement}}).Merge()
+        Next
+        Using workbook = SpreadsheetDocument.Open(xlsxPath, False)
+            Return workbook.WorkbookPart.WorksheetParts.Single().Worksheet.Descendants(Of DocumentFormat.OpenXml.Spreadsheet.Cell)().
+                Select(Function(c) c.CellReference.Value & "=" & If(c.CellValue Is Nothing, "", c.CellValue.Text)).ToArray()
+        End Using
+    End Function
+
+    ''' <summary>037: an empty grid merged again removes the grid rows of the first merge.</summary>
+    <Fact>
+    Public Sub EmptyGridMergedAgainRemovesTheRowsOfTheFirstMerge()
+        Assert.Equal({"A1=", "A2=9"}, ColumnAAfterTwoGridMerges(""))
+    End Sub
+
+    ''' <summary>037: a grid of no rows merged again removes the grid rows of the first merge, and only those.</summary>
+    <Fact>
+    Public Sub GridOfNoRowsMergedAgainKeepsTheRowBelowTheGrid()
+        Assert.Equal({"A1=1", "A2=9"}, ColumnAAfterTwoGridMerges("<grid/>"))
+    End Sub
+
+    ''' <summary>
     ''' 026: Word, Excel, mail, picture and PDF files become PDFs (a PDF is its own); each PDF has
     ''' the pages and text of its source.
     ''' </summary>
