@@ -36,7 +36,7 @@ Namespace Model.Providers.Database
       Dim command As New SqlCommand("DeleteWorkflowInstance", connection)
 
       With command.Parameters
-        .Add("@WorkflowInstanceInternalId", SqlDbType.Int).Value = workflowInstanceInternalId
+        .Add("@WorkflowInstanceInternalId", SqlDbType.BigInt).Value = workflowInstanceInternalId
       End With
 
       command.CommandType = CommandType.StoredProcedure
