@@ -34,6 +34,34 @@ Public Class SetupTests
     End Sub
 
     <Fact>
+    Public Sub Install_OfAPackageTheInstallerCannotOpenIsNotToldComplete()
+        Dim here = Path.GetDirectoryName(GetType(InstallTry).Assembly.Location)
+        Dim installer = Path.GetFullPath(Path.Combine(here, "..", "..", "..", "stubs", "WindowsInstaller"))
+        Dim work = Path.Combine(Path.GetTempPath(), "setup-" & Guid.NewGuid().ToString("N"))
+        For Each key In {"uninstall", "installer/userdata/s-1-5-18/products"}
+            Directory.CreateDirectory(Path.Combine(work, "registry/LocalMachine/software/microsoft/windows/currentversion", key))
+        Next
+        Directory.CreateDirectory(Path.Combine(work, "files"))
+        Dim package = Path.Combine(here, "GartaNiaSetup.msi")
+        Process.Start("sh", $"""{installer}/package.sh"" ""{work}/files"" ""{package}"" GartaNia {{D1A7FD2D-F2D5-494F-968B-DA1BF38E86B4}}").WaitForExit()
+        ' Cut short after its first lines: the installer cannot open it and ends with 1619.
+        File.WriteAllText(package, "#!/usr/bin/env msiexec" & vbLf & "ProductName=GartaNia" & vbLf)
+        Try
+            Dim info As New ProcessStartInfo("mono", $"""{GetType(InstallTry).Assembly.Location}"" setup ""{work}/target""") With {.UseShellExecute = False, .RedirectStandardOutput = True}
+            info.EnvironmentVariables("PATH") = installer & ":" & Environment.GetEnvironmentVariable("PATH")
+            info.EnvironmentVariables("MONO_REGISTRY_PATH") = Path.Combine(work, "registry")
+            Using child = Process.Start(info)
+                Dim output = child.StandardOutput.ReadToEndAsync()
+                If Not child.WaitForExit(60000) Then child.Kill()
+                Assert.Contains("message: An error occured while installing GartaNia", output.Result)
+                Assert.DoesNotContain("Installation complete!", output.Result)
+            End Using
+        Finally
+            File.Delete(package)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub InstallFolderNeedsADirectoryPartOrAnExistingFolder()
         Using form As New Global.Setup.InstallForm()
             Assert.False(form.ValidatePath("GartaNia"))
