@@ -199,6 +199,34 @@ Partial Public Class StudioTests
     End Sub
 
     ''' <summary>
+    ''' In the designer window of workflow 1 Edit property opens approverId in its dialog; a new name typed there and
+    ''' Cancel leave the property's name as it was.
+    ''' </summary>
+    <Fact>
+    Public Sub EditPropertyCancelledInTheDesignerLeavesThePropertysName()
+        Dim name As String = Nothing
+        InStudio(Sub(studio)
+                     WhenShown("Form", Sub(box) UserInput.Press(Find(Of Button)(box, "save")))
+                     WhenShown("DesignWorkflowForm", Sub(form)
+                                                         WhenShown("AddPropertyForm", Sub(dialog)
+                                                                                          UserInput.TypeInto(Find(Of TextBox)(dialog, "PropertyNameTextBox"), "reviewerId")
+                                                                                          UserInput.Press(Find(Of Button)(dialog, "CloseButton"))
+                                                                                      End Sub)
+                                                         UserInput.Press(FindItem(form, "EditPropertyButtonItem"))
+                                                         Settle()
+                                                         name = DirectCast(Member(form, "CurrentProperty"), WorkflowVersionProperty).Name
+                                                         WhenShown("MessageBoxForm", Sub(box) ClickButton(box, "No"))
+                                                         UserInput.Press(DirectCast(Member(form, "Office2007StartButton"), DevComponents.DotNetBar.BaseItem))
+                                                         Settle()
+                                                         UserInput.Press(DirectCast(Member(form, "ExitButtonItem"), DevComponents.DotNetBar.BaseItem))
+                                                         Settle()
+                                                     End Sub)
+                     OpenInDesigner(studio, 1)
+                 End Sub)
+        Assert.Equal("approverId", name)
+    End Sub
+
+    ''' <summary>
     ''' In the designer window of workflow 1 Add property lists the new property by its name, selected; Delete property
     ''' on approverId's row selects the property that takes its place, and Save stores the one left with the new version.
     ''' </summary>
