@@ -55,11 +55,12 @@ Namespace Model.Workflow
     Private Shared ReadOnly Property SerializationXmlWriterSettings() As XmlWriterSettings
       Get
         If _SerializationXmlWriterSettings Is Nothing Then
-          _SerializationXmlWriterSettings = New XmlWriterSettings()
+          Dim settings As New XmlWriterSettings()
           ' Newlines inside values are written unchanged. With CheckCharacters off, characters
           ' that are invalid in XML are written instead of rejected.
-          _SerializationXmlWriterSettings.NewLineHandling = NewLineHandling.None
-          _SerializationXmlWriterSettings.CheckCharacters = False
+          settings.NewLineHandling = NewLineHandling.None
+          settings.CheckCharacters = False
+          _SerializationXmlWriterSettings = settings
         End If
         Return _SerializationXmlWriterSettings
       End Get
