@@ -67,13 +67,14 @@ Public Class WorkflowInstanceLogWrapper
     Private Shared ReadOnly Property SerializationXmlWriterSettings() As XmlWriterSettings
         Get
             If _SerializationXmlWriterSettings Is Nothing Then
-                _SerializationXmlWriterSettings = New XmlWriterSettings()
+                Dim settings As New XmlWriterSettings()
                 ' Newlines in Message are kept exactly as written, so multi-line text round-trips
                 ' unchanged.
-                _SerializationXmlWriterSettings.NewLineHandling = NewLineHandling.None
+                settings.NewLineHandling = NewLineHandling.None
                 ' Allows characters outside the XML range in Message. The reader settings below
                 ' must match, or reading such output fails.
-                _SerializationXmlWriterSettings.CheckCharacters = False
+                settings.CheckCharacters = False
+                _SerializationXmlWriterSettings = settings
             End If
 
             Return _SerializationXmlWriterSettings
