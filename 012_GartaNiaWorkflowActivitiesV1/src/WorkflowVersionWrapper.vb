@@ -47,14 +47,15 @@ Public Class WorkflowVersionWrapper
     Private Shared ReadOnly Property SerializationXmlWriterSettings() As XmlWriterSettings
         Get
             If _SerializationXmlWriterSettings Is Nothing Then
-                _SerializationXmlWriterSettings = New XmlWriterSettings()
+                Dim settings As New XmlWriterSettings()
                 ' Newlines inside values are written exactly as they are, so text such as the file
                 ' name comes back unchanged.
-                _SerializationXmlWriterSettings.NewLineHandling = NewLineHandling.None
+                settings.NewLineHandling = NewLineHandling.None
                 ' Lets values with characters outside the XML character range be written. The
                 ' reader settings must keep CheckCharacters False too, or such output fails to
                 ' read.
-                _SerializationXmlWriterSettings.CheckCharacters = False
+                settings.CheckCharacters = False
+                _SerializationXmlWriterSettings = settings
             End If
 
             Return _SerializationXmlWriterSettings
