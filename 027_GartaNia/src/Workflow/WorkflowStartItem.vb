@@ -105,10 +105,11 @@ Namespace Workflow
             Get
                 If _SerializationXmlWriterSettings Is Nothing Then
 
-                    _SerializationXmlWriterSettings = New XmlWriterSettings()
+                    Dim settings As New XmlWriterSettings()
 
-                    _SerializationXmlWriterSettings.NewLineHandling = NewLineHandling.None
-                    _SerializationXmlWriterSettings.CheckCharacters = False
+                    settings.NewLineHandling = NewLineHandling.None
+                    settings.CheckCharacters = False
+                    _SerializationXmlWriterSettings = settings
                 End If
 
                 Return _SerializationXmlWriterSettings
