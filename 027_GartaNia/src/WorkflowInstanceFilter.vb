@@ -68,10 +68,11 @@ Public Class WorkflowInstanceFilter
     Private Shared ReadOnly Property SerializationXmlWriterSettings As XmlWriterSettings
         Get
             If _SerializationXmlWriterSettings Is Nothing Then
-                _SerializationXmlWriterSettings = New XmlWriterSettings
-                _SerializationXmlWriterSettings.NewLineHandling = NewLineHandling.None
+                Dim settings As New XmlWriterSettings
+                settings.NewLineHandling = NewLineHandling.None
 
-                _SerializationXmlWriterSettings.CheckCharacters = False
+                settings.CheckCharacters = False
+                _SerializationXmlWriterSettings = settings
             End If
             Return _SerializationXmlWriterSettings
         End Get
