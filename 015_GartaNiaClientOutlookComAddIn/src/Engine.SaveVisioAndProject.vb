@@ -176,9 +176,9 @@ Partial Public Class Engine
                 IsSourceReadOnly = ProjectApp.ActiveProject.ReadOnly
 
                 FileNameOfProjectDocument = Path.Combine(SaveFolder, ProjectApp.ActiveProject.Name)
-                ' The check is case-sensitive. "Plan" becomes "Plan.mpp", but "Plan.MPP" becomes
-                ' "Plan.MPP.mpp".
-                If Not FileNameOfProjectDocument.EndsWith(".mpp") Then
+                ' The check ignores case. "Plan" becomes "Plan.mpp", and "Plan.MPP" gets no
+                ' second extension.
+                If Not FileNameOfProjectDocument.EndsWith(".mpp", StringComparison.OrdinalIgnoreCase) Then
                     FileNameOfProjectDocument = FileNameOfProjectDocument & ".mpp"
                 End If
                 Track("Document will be temporary saved to: " & FileNameOfProjectDocument)
@@ -236,7 +236,7 @@ Partial Public Class Engine
                 ' A plan that is saved and writable is saved again under the name built by
                 ' GetPathForDocument, which may differ from its current file.
                 FileNameOfProjectDocument = GetPathForDocument(ProjectApp.ActiveProject.Path, ProjectApp.ActiveProject.Name, ProjectApp.ActiveProject, Nothing, False, documentId)
-                If Not FileNameOfProjectDocument.EndsWith(".mpp") Then
+                If Not FileNameOfProjectDocument.EndsWith(".mpp", StringComparison.OrdinalIgnoreCase) Then
                     FileNameOfProjectDocument = FileNameOfProjectDocument & ".mpp"
                 End If
                 ' Only the "Save as draft and continue" path passes True. Its failure is reported
