@@ -1405,20 +1405,20 @@ Namespace Model.Explorers
                     ' first of October.
                     result = (New Date(dateTimeNow.Year, 3 * ((dateTimeNow.Month - 1) \ 3) + 1, 1)).Date
                 Case Enums.PredeterminedDate.ThisWeek
-                    ' With Monday (1) as the culture's first day and today a Wednesday (3),
-                    ' AddDays(1-3) goes two days back, to this week's Monday.
-                    result = dateTimeNow.AddDays(System.Threading.Thread.CurrentThread.CurrentCulture.DateTimeFormat.FirstDayOfWeek - dateTimeNow.DayOfWeek).Date
+                    ' Days back to the culture's first day, kept in 0..6. With Monday (1) first and
+                    ' today a Wednesday (3), (3-1+7) Mod 7 = 2 days back, to this week's Monday.
+                    result = dateTimeNow.AddDays(-((dateTimeNow.DayOfWeek - System.Threading.Thread.CurrentThread.CurrentCulture.DateTimeFormat.FirstDayOfWeek + 7) Mod 7)).Date
                 Case Enums.PredeterminedDate.NextWeek
                     ' The same as ThisWeek, moved seven days later.
-                    result = dateTimeNow.AddDays(7 + System.Threading.Thread.CurrentThread.CurrentCulture.DateTimeFormat.FirstDayOfWeek - dateTimeNow.DayOfWeek).Date
+                    result = dateTimeNow.AddDays(7 - ((dateTimeNow.DayOfWeek - System.Threading.Thread.CurrentThread.CurrentCulture.DateTimeFormat.FirstDayOfWeek + 7) Mod 7)).Date
                 Case Enums.PredeterminedDate.LastYear
                     result = (New Date(dateTimeNow.Year, 12, 31)).Date
                 Case Enums.PredeterminedDate.LastQuarter
                     result = (New Date(dateTimeNow.Year, 3 * ((dateTimeNow.Month - 1) \ 3) + 1, 1)).AddMonths(3).AddDays(-1).Date
                 Case Enums.PredeterminedDate.ThisMonth
-                    result = dateTimeNow.AddDays(6 + System.Threading.Thread.CurrentThread.CurrentCulture.DateTimeFormat.FirstDayOfWeek - dateTimeNow.DayOfWeek).Date
+                    result = dateTimeNow.AddDays(6 - ((dateTimeNow.DayOfWeek - System.Threading.Thread.CurrentThread.CurrentCulture.DateTimeFormat.FirstDayOfWeek + 7) Mod 7)).Date
                 Case Enums.PredeterminedDate.NextMonth
-                    result = dateTimeNow.AddDays(13 + System.Threading.Thread.CurrentThread.CurrentCulture.DateTimeFormat.FirstDayOfWeek - dateTimeNow.DayOfWeek).Date
+                    result = dateTimeNow.AddDays(13 - ((dateTimeNow.DayOfWeek - System.Threading.Thread.CurrentThread.CurrentCulture.DateTimeFormat.FirstDayOfWeek + 7) Mod 7)).Date
             End Select
             Return result
         End Function
