@@ -74,10 +74,9 @@ Public Class DebugForm
                             objFoundItem.SubItems.Add("Params")
 
                             Dim lLen As Integer = CInt(lMsg.BodyStream.Length)
-                            ' The VB array bound is the upper index, so the buffer holds lLen + 1
-                            ' bytes and its last byte stays zero when it is passed to
-                            ' ByteArrayToString.
-                            Dim lBuffer(lLen) As Byte
+                            ' The VB array bound is the upper index, so lLen - 1 gives a buffer of
+                            ' exactly lLen bytes and no trailing zero reaches ByteArrayToString.
+                            Dim lBuffer(lLen - 1) As Byte
                             lMsg.BodyStream.Read(lBuffer, 0, lLen)
 
                             Dim lXML As String = Gartania.StringHelperFunctions.String.ByteArrayToString(lBuffer)
