@@ -170,7 +170,7 @@ Public Class CVRApiFunctions
 						' A unit is skipped only if its end date parses and is strictly before
 						' today. Units with no end date, an unparseable one, or one ending
 						' today are kept.
-						If Not String.IsNullOrEmpty(p.periode.gyldigTil) AndAlso Date.TryParse(p.periode.gyldigTil, endDate) Then
+						If p.periode IsNot Nothing AndAlso Not String.IsNullOrEmpty(p.periode.gyldigTil) AndAlso Date.TryParse(p.periode.gyldigTil, endDate) Then
 							If endDate < Date.Today Then
 								isValid = False
 							End If
@@ -264,7 +264,7 @@ Public Class CVRApiFunctions
 					For Each p As JSON_functions.JsonModel.CVR.CVRResponseBase.Penheder In hit._source.Vrvirksomhed.penheder
 						Dim isValid As Boolean = True
 						Dim endDate As Date
-						If Not String.IsNullOrEmpty(p.periode.gyldigTil) AndAlso Date.TryParse(p.periode.gyldigTil, endDate) Then
+						If p.periode IsNot Nothing AndAlso Not String.IsNullOrEmpty(p.periode.gyldigTil) AndAlso Date.TryParse(p.periode.gyldigTil, endDate) Then
 							If endDate < Date.Today Then
 								isValid = False
 							End If
