@@ -195,16 +195,12 @@ Public Class File
     End Sub
 
     Public Shared Sub RevokePermissions(ByVal filePath As String, ByVal revokeFromAccount As String, ByVal rights As FileSystemRights, ByVal accessControlType As AccessControlType)
-        Try
-            Dim doc As New FileInfo(filePath)
-            Dim acl As New FileSecurity()
-            Dim SID As IdentityReference = New NTAccount(revokeFromAccount).Translate(GetType(SecurityIdentifier))
-            acl = doc.GetAccessControl()
-            acl.RemoveAccessRule(New FileSystemAccessRule(SID, rights, accessControlType))
-            doc.SetAccessControl(acl)
-        Catch ex As Exception
-            'void catch
-        End Try
+        Dim doc As New FileInfo(filePath)
+        Dim acl As New FileSecurity()
+        Dim SID As IdentityReference = New NTAccount(revokeFromAccount).Translate(GetType(SecurityIdentifier))
+        acl = doc.GetAccessControl()
+        acl.RemoveAccessRule(New FileSystemAccessRule(SID, rights, accessControlType))
+        doc.SetAccessControl(acl)
     End Sub
 
 
@@ -236,9 +232,9 @@ Public Class File
             DeleteFile(pathTosave, "")
         End If
         Try
-            Dim outputStream As New FileStream(pathTosave, FileMode.Create)
-            outputStream.Write(byteData, 0, byteData.Length)
-            outputStream.Close()
+            Using outputStream As New FileStream(pathTosave, FileMode.Create)
+                outputStream.Write(byteData, 0, byteData.Length)
+            End Using
             If [readOnly] Then
                 Dim info As New FileInfo(pathTosave)
                 info.IsReadOnly = True
@@ -253,10 +249,10 @@ Public Class File
     Public Shared Function StreamFile(ByVal filename As String) As Byte()
         Dim byteData As Byte() = Nothing
         Try
-            Dim fs As New FileStream(filename, FileMode.Open, FileAccess.Read)
-            ReDim byteData(fs.Length - 1)
-            fs.Read(byteData, 0, CInt(fs.Length))
-            fs.Close()
+            Using fs As New FileStream(filename, FileMode.Open, FileAccess.Read)
+                ReDim byteData(fs.Length - 1)
+                fs.Read(byteData, 0, CInt(fs.Length))
+            End Using
         Catch ex As Exception
         End Try
         Return byteData
@@ -932,8 +928,8 @@ Public Class File
         End If
 
         If FileExists(file1) AndAlso FileExists(file2) Then
-            Using f1 As New FileStream(file1, FileMode.Open)
-                Using f2 As New FileStream(file2, FileMode.Open)
+            Using f1 As New FileStream(file1, FileMode.Open, FileAccess.Read, FileShare.Read)
+                Using f2 As New FileStream(file2, FileMode.Open, FileAccess.Read, FileShare.Read)
                     If f1.Length <> f2.Length Then
                         Return False
                     End If
