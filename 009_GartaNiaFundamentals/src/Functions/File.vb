@@ -92,8 +92,8 @@ Public Class File
         If file1 = file2 Then Return True
         If (FileExists(file1) AndAlso FileExists(file2)) Then
             Try
-                Using fs1 As FileStream = New FileStream(file1, FileMode.Open)
-                    Using fs2 As FileStream = New FileStream(file2, FileMode.Open)
+                Using fs1 As FileStream = New FileStream(file1, FileMode.Open, FileAccess.Read, FileShare.Read)
+                    Using fs2 As FileStream = New FileStream(file2, FileMode.Open, FileAccess.Read, FileShare.Read)
 
                         'Verify that filestream have the same length
                         If Not (fs1.Length = fs2.Length) Then
@@ -167,9 +167,9 @@ Public Class File
         Functions.Folder.CheckExistsOrCreateFolder(Path.GetDirectoryName(pathTosave))
 
         Try
-            Dim fs As New FileStream(pathTosave, FileMode.Create)
-            fs.Write(byteData, 0, byteData.Length)
-            fs.Close()
+            Using fs As New FileStream(pathTosave, FileMode.Create)
+                fs.Write(byteData, 0, byteData.Length)
+            End Using
         Catch ex As Exception
 
             Return String.Empty
@@ -185,10 +185,10 @@ Public Class File
     Public Shared Function StreamFile(filename As String) As Byte()
         Dim ar As Byte() = Nothing
         Try
-            Dim fs As New FileStream(filename, FileMode.Open, FileAccess.Read)
-            ReDim ar(fs.Length - 1)
-            fs.Read(ar, 0, System.Convert.ToInt32(fs.Length))
-            fs.Close()
+            Using fs As New FileStream(filename, FileMode.Open, FileAccess.Read)
+                ReDim ar(fs.Length - 1)
+                fs.Read(ar, 0, System.Convert.ToInt32(fs.Length))
+            End Using
         Catch
         End Try
         Return ar
