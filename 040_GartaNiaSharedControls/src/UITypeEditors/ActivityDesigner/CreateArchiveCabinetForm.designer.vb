@@ -137,7 +137,7 @@ Partial Class CreateArchiveCabinetForm
         Me.OUFolderLocationSelector.Location = New System.Drawing.Point(153, 109)
         Me.OUFolderLocationSelector.Margin = New System.Windows.Forms.Padding(3, 3, 20, 3)
         Me.OUFolderLocationSelector.Name = "OUFolderLocationSelector"
-        Me.OUFolderLocationSelector.ObjectToLocate = GartaNia.Fundamentals.Enums.TableId.DocumentTable
+        Me.OUFolderLocationSelector.ObjectToLocate = GartaNia.Fundamentals.Enums.TableId.OUFolder
         Me.OUFolderLocationSelector.Size = New System.Drawing.Size(263, 28)
         Me.OUFolderLocationSelector.TabIndex = 8
         '
