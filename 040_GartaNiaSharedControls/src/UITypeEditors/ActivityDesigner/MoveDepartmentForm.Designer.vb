@@ -37,7 +37,7 @@ Partial Class MoveDepartmentForm
         Me.ItemToMoveSelector.Location = New System.Drawing.Point(153, 3)
         Me.ItemToMoveSelector.Margin = New System.Windows.Forms.Padding(3, 3, 20, 3)
         Me.ItemToMoveSelector.Name = "ItemToMoveSelector"
-        Me.ItemToMoveSelector.ObjectToLocate = GartaNia.Fundamentals.Enums.TableId.EmployeeDepartment
+        Me.ItemToMoveSelector.ObjectToLocate = GartaNia.Fundamentals.Enums.TableId.OU
         Me.ItemToMoveSelector.Size = New System.Drawing.Size(263, 28)
         Me.ItemToMoveSelector.TabIndex = 8
         '
@@ -91,7 +91,7 @@ Partial Class MoveDepartmentForm
         Me.TargetLocationSelector.Location = New System.Drawing.Point(153, 37)
         Me.TargetLocationSelector.Margin = New System.Windows.Forms.Padding(3, 3, 20, 3)
         Me.TargetLocationSelector.Name = "TargetLocationSelector"
-        Me.TargetLocationSelector.ObjectToLocate = GartaNia.Fundamentals.Enums.TableId.EmployeeDepartment
+        Me.TargetLocationSelector.ObjectToLocate = GartaNia.Fundamentals.Enums.TableId.OU
         Me.TargetLocationSelector.Size = New System.Drawing.Size(263, 28)
         Me.TargetLocationSelector.TabIndex = 11
         '
