@@ -8,6 +8,7 @@ Public Class GetPathCache
 #Region "Private members"
 
   Private Shared _GetPathCache As Dictionary(Of String, GartaNiaObjectList(Of PathElement))
+  Private Shared ReadOnly _CacheLock As New Object()
 
 #End Region
 
@@ -39,7 +40,9 @@ Public Class GetPathCache
   ''' clears the GetPath cache.
   ''' </summary>
   Public Shared Sub ClearCache()
-    _GetPathCache = Nothing
+    SyncLock _CacheLock
+      _GetPathCache = Nothing
+    End SyncLock
   End Sub
 
 
@@ -58,23 +61,24 @@ Public Class GetPathCache
     ' is not part of the key, so cached paths are shared across users.
     Dim cacheKey As String = nodeId.ToString() & ";" & CType(nodeType, Integer).ToString()
 
-    If GetPathCache.ContainsKey(cacheKey) Then
-      ' The same list instance is handed to every caller, so changing it changes the cached
-      ' path.
-      Return GetPathCache(cacheKey)
-    End If
+    SyncLock _CacheLock
+      If GetPathCache.ContainsKey(cacheKey) Then
+        ' The same list instance is handed to every caller, so changing it changes the cached
+        ' path.
+        Return GetPathCache(cacheKey)
+      End If
 
-    Dim parentPath As GartaNiaObjectList(Of PathElement) = provider.PathElement.GetPath(nodeType, nodeId)
+      Dim parentPath As GartaNiaObjectList(Of PathElement) = provider.PathElement.GetPath(nodeType, nodeId)
 
-    ' A Nothing result is not cached and is looked up again on the next call.
-    If parentPath Is Nothing Then
+      ' A Nothing result is not cached and is looked up again on the next call.
+      If parentPath Is Nothing Then
+        Return parentPath
+      End If
+
+      GetPathCache.Add(cacheKey, parentPath)
+
       Return parentPath
-    End If
-
-    ' Add throws if the key is already present.
-    GetPathCache.Add(cacheKey, parentPath)
-
-    Return parentPath
+    End SyncLock
 
 
   End Function
