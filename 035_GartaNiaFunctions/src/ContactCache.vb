@@ -4,9 +4,12 @@ Imports GartaNia.Fundamentals.Model.AddressBook
 
 Public Class ContactCache
     Private Shared _ContactCache As GartaNiaDictionary(Of Integer, Contact)
+    Private Shared ReadOnly _CacheLock As New Object()
 
     Public Shared Sub ClearCache()
-        _ContactCache = Nothing
+        SyncLock _CacheLock
+            _ContactCache = Nothing
+        End SyncLock
     End Sub
 
     Public Shared Property ContactCache() As GartaNiaDictionary(Of Integer, Contact)
@@ -27,18 +30,20 @@ Public Class ContactCache
     ''' call.
     ''' </summary>
     Public Shared Function ContactCache_LoadById(provider As Provider, contactId As Integer) As Contact
-        If ContactCache.ContainsKey(contactId) Then
-            Return ContactCache(contactId)
-        Else
-            Dim returnValue = Contact.LoadById(provider, contactId, False, False)
+        SyncLock _CacheLock
+            If ContactCache.ContainsKey(contactId) Then
+                Return ContactCache(contactId)
+            Else
+                Dim returnValue = Contact.LoadById(provider, contactId, False, False)
 
-            If returnValue IsNot Nothing Then
-                ' The entry is stored under the loaded contact's own ContactId, not under the
-                ' requested id.
-                ContactCache.Add(returnValue.ContactId, returnValue)
+                If returnValue IsNot Nothing Then
+                    ' The entry is stored under the loaded contact's own ContactId, not under the
+                    ' requested id.
+                    ContactCache.Add(returnValue.ContactId, returnValue)
+                End If
+
+                Return returnValue
             End If
-
-            Return returnValue
-        End If
+        End SyncLock
     End Function
 End Class
