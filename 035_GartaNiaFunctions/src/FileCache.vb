@@ -10,6 +10,7 @@ Public Class FileCache
 #Region "Private members"
 
   Private Shared _FileCache As GartaNiaDictionary(Of Integer, Fundamentals.Model.File)
+  Private Shared ReadOnly _CacheLock As New Object()
 
 #End Region
 
@@ -32,21 +33,25 @@ Public Class FileCache
 #Region "Public Methods"
 
   Public Shared Sub ClearCache()
-    _FileCache = Nothing
+    SyncLock _CacheLock
+      _FileCache = Nothing
+    End SyncLock
   End Sub
 
   Public Shared Function LoadFileById(ByVal provider As Provider, ByVal fileId As Integer) As Fundamentals.Model.File
 
     Dim loadedFile As Fundamentals.Model.File
 
-    If FileCache.ContainsKey(fileId) Then
-      loadedFile = FileCache(fileId)
-    Else
-      ' Files are cached in the form loaded with these fixed options.
-      loadedFile = Fundamentals.Model.File.LoadById(provider, fileId, False, False, True, True, False, False)
-      ' A Nothing result is not cached, so a missing file is queried again on every call.
-      If loadedFile IsNot Nothing Then FileCache.Add(loadedFile.Id, loadedFile)
-    End If
+    SyncLock _CacheLock
+      If FileCache.ContainsKey(fileId) Then
+        loadedFile = FileCache(fileId)
+      Else
+        ' Files are cached in the form loaded with these fixed options.
+        loadedFile = Fundamentals.Model.File.LoadById(provider, fileId, False, False, True, True, False, False)
+        ' A Nothing result is not cached, so a missing file is queried again on every call.
+        If loadedFile IsNot Nothing Then FileCache.Add(loadedFile.Id, loadedFile)
+      End If
+    End SyncLock
 
     Return loadedFile
 
