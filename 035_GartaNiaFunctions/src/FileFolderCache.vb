@@ -11,6 +11,7 @@ Public Class FileFolderCache
 #Region "Private members"
 
   Private Shared _FileFolderCache As GartaNiaDictionary(Of Integer, Fundamentals.Model.FileFolder)
+  Private Shared ReadOnly _CacheLock As New Object()
 
 #End Region
 
@@ -33,21 +34,25 @@ Public Class FileFolderCache
 #Region "Public Methods"
 
   Public Shared Sub ClearCache()
-    _FileFolderCache = Nothing
+    SyncLock _CacheLock
+      _FileFolderCache = Nothing
+    End SyncLock
   End Sub
 
   Public Shared Function LoadFileFolderById(ByVal provider As Provider, ByVal fileFolderId As Integer) As Fundamentals.Model.FileFolder
 
     Dim loadedFolder As Fundamentals.Model.FileFolder
 
-    If FileFolderCache.ContainsKey(fileFolderId) Then
-      loadedFolder = FileFolderCache(fileFolderId)
-    Else
-      ' Folders are cached in the form loaded with the False option.
-      loadedFolder = Fundamentals.Model.FileFolder.LoadById(provider, fileFolderId, False)
-      ' A Nothing result is not cached, so a missing folder is queried again each time.
-      If loadedFolder IsNot Nothing Then FileFolderCache.Add(loadedFolder.Id, loadedFolder)
-    End If
+    SyncLock _CacheLock
+      If FileFolderCache.ContainsKey(fileFolderId) Then
+        loadedFolder = FileFolderCache(fileFolderId)
+      Else
+        ' Folders are cached in the form loaded with the False option.
+        loadedFolder = Fundamentals.Model.FileFolder.LoadById(provider, fileFolderId, False)
+        ' A Nothing result is not cached, so a missing folder is queried again each time.
+        If loadedFolder IsNot Nothing Then FileFolderCache.Add(loadedFolder.Id, loadedFolder)
+      End If
+    End SyncLock
 
     Return loadedFolder
 
