@@ -9,6 +9,7 @@ Imports CommonEnums
 Public Class CustomFieldsCache
 
     Private Shared _CustomFieldsCache As Dictionary(Of Integer, GartaNiaDictionary(Of String, Fundamentals.Model.MetaForms.Field))
+    Private Shared ReadOnly _CacheLock As New Object()
 
     Private Shared ReadOnly Property gv As Dictionary(Of Integer, GartaNiaDictionary(Of String, Fundamentals.Model.MetaForms.Field))
         Get
@@ -28,27 +29,31 @@ Public Class CustomFieldsCache
     ''' </summary>
     Public Shared ReadOnly Property CustomFields(provider As Provider, formId As Integer) As GartaNiaDictionary(Of String, Fundamentals.Model.MetaForms.Field)
         Get
-            If gv.ContainsKey(formId) Then
-                Return gv.Item(formId)
-            Else
-                Dim fieldsDictionary As GartaNiaDictionary(Of String, Fundamentals.Model.MetaForms.Field) = Fundamentals.Model.MetaForms.Field.LoadByFormIdToDictionary(provider, formId)
-                gv.Add(formId, fieldsDictionary)
+            Dim fieldsDictionary As GartaNiaDictionary(Of String, Fundamentals.Model.MetaForms.Field)
 
-                ' The fields are copied into the form's MetaFormCache entry only if that form
-                ' is already cached there and has no dictionary yet. An empty result is stored
-                ' there as an empty CustomFields list instead.
-                If MetaFormCache.MetaFormWithoutLoad(formId) IsNot Nothing Then
-                    If MetaFormCache.MetaFormWithoutLoad(formId).CustomFieldsDictionaryWithoutLoad Is Nothing Then
-                        If fieldsDictionary IsNot Nothing AndAlso fieldsDictionary.Count = 0 Then
-                            MetaFormCache.MetaFormWithoutLoad(formId).CustomFields = New GartaNiaObjectList(Of Fundamentals.Model.MetaForms.Field)
-                        Else
-                            MetaFormCache.MetaFormWithoutLoad(formId).CustomFieldsDictionaryWithoutLoad = fieldsDictionary
-                        End If
+            ' MetaFormCache is used only after this lock is released, as MetaFormCache.MetaForm
+            ' holds its own lock while it calls CustomFieldsWithoutLoad.
+            SyncLock _CacheLock
+                If gv.ContainsKey(formId) Then Return gv.Item(formId)
+
+                fieldsDictionary = Fundamentals.Model.MetaForms.Field.LoadByFormIdToDictionary(provider, formId)
+                gv.Add(formId, fieldsDictionary)
+            End SyncLock
+
+            ' The fields are copied into the form's MetaFormCache entry only if that form
+            ' is already cached there and has no dictionary yet. An empty result is stored
+            ' there as an empty CustomFields list instead.
+            If MetaFormCache.MetaFormWithoutLoad(formId) IsNot Nothing Then
+                If MetaFormCache.MetaFormWithoutLoad(formId).CustomFieldsDictionaryWithoutLoad Is Nothing Then
+                    If fieldsDictionary IsNot Nothing AndAlso fieldsDictionary.Count = 0 Then
+                        MetaFormCache.MetaFormWithoutLoad(formId).CustomFields = New GartaNiaObjectList(Of Fundamentals.Model.MetaForms.Field)
+                    Else
+                        MetaFormCache.MetaFormWithoutLoad(formId).CustomFieldsDictionaryWithoutLoad = fieldsDictionary
                     End If
                 End If
-
-                Return fieldsDictionary
             End If
+
+            Return fieldsDictionary
         End Get
     End Property
 
@@ -67,13 +72,15 @@ Public Class CustomFieldsCache
             ' Nothing or empty values are ignored, and an existing entry is never replaced, so
             ' the first non-empty value set for a form wins.
             If value IsNot Nothing AndAlso value.Count > 0 Then
-                If _CustomFieldsCache Is Nothing Then
-                    _CustomFieldsCache = New Dictionary(Of Integer, GartaNiaDictionary(Of String, Fundamentals.Model.MetaForms.Field))
-                End If
+                SyncLock _CacheLock
+                    If _CustomFieldsCache Is Nothing Then
+                        _CustomFieldsCache = New Dictionary(Of Integer, GartaNiaDictionary(Of String, Fundamentals.Model.MetaForms.Field))
+                    End If
 
-                If Not _CustomFieldsCache.ContainsKey(formId) Then
-                    _CustomFieldsCache.Add(formId, value)
-                End If
+                    If Not _CustomFieldsCache.ContainsKey(formId) Then
+                        _CustomFieldsCache.Add(formId, value)
+                    End If
+                End SyncLock
             End If
         End Set
     End Property
@@ -83,7 +90,9 @@ Public Class CustomFieldsCache
     ''' provider.
     ''' </summary>
     Public Shared Sub ClearCache()
-        _CustomFieldsCache = Nothing
+        SyncLock _CacheLock
+            _CustomFieldsCache = Nothing
+        End SyncLock
     End Sub
 
 End Class
