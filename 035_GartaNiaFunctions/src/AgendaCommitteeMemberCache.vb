@@ -7,6 +7,7 @@ Imports GartaNia.Fundamentals.Model
 Public Class AgendaCommitteeMemberCache
 #Region "   Properties"
     Private Shared _CommitteeMemberCache As GartaNiaDictionary(Of Integer, GartaNiaObjectList(Of Fundamentals.Model.Agenda.CommitteeMember))
+    Private Shared ReadOnly _CacheLock As New Object()
     Private Shared Property CommitteeMemberCache() As GartaNiaDictionary(Of Integer, GartaNiaObjectList(Of Fundamentals.Model.Agenda.CommitteeMember))
         Get
             If _CommitteeMemberCache Is Nothing Then
@@ -23,20 +24,24 @@ Public Class AgendaCommitteeMemberCache
 
 #Region "   Public methods"
     Public Shared Sub ClearCache()
-        _CommitteeMemberCache = Nothing
+        SyncLock _CacheLock
+            _CommitteeMemberCache = Nothing
+        End SyncLock
     End Sub
 
     Public Shared Function LoadByCommitteeId(provider As Provider, committeeId As Integer) As GartaNiaObjectList(Of Fundamentals.Model.Agenda.CommitteeMember)
-        If CommitteeMemberCache.ContainsKey(committeeId) Then
-            Return CommitteeMemberCache(committeeId)
-        Else
-            Dim result As GartaNiaObjectList(Of Fundamentals.Model.Agenda.CommitteeMember) = Fundamentals.Model.Agenda.CommitteeMember.LoadByCommitteeId(provider, committeeId)
-            ' A null load is stored as an empty list, so a committee without members is queried
-            ' once and callers can always iterate the result.
-            If result Is Nothing Then result = New GartaNiaObjectList(Of Fundamentals.Model.Agenda.CommitteeMember)
-            CommitteeMemberCache.Add(committeeId, result)
-            Return result
-        End If
+        SyncLock _CacheLock
+            If CommitteeMemberCache.ContainsKey(committeeId) Then
+                Return CommitteeMemberCache(committeeId)
+            Else
+                Dim result As GartaNiaObjectList(Of Fundamentals.Model.Agenda.CommitteeMember) = Fundamentals.Model.Agenda.CommitteeMember.LoadByCommitteeId(provider, committeeId)
+                ' A null load is stored as an empty list, so a committee without members is queried
+                ' once and callers can always iterate the result.
+                If result Is Nothing Then result = New GartaNiaObjectList(Of Fundamentals.Model.Agenda.CommitteeMember)
+                CommitteeMemberCache.Add(committeeId, result)
+                Return result
+            End If
+        End SyncLock
     End Function
 #End Region
 End Class
