@@ -7,6 +7,7 @@ Imports GartaNia.Fundamentals.Model
 Public Class AgendaMeetingMemberCache
 #Region "   Properties"
     Private Shared _MeetingMemberCache As GartaNiaDictionary(Of Integer, GartaNiaObjectList(Of Fundamentals.Model.Agenda.AgendaMeetingMember))
+    Private Shared ReadOnly _CacheLock As New Object()
     Private Shared Property MeetingMemberCache() As GartaNiaDictionary(Of Integer, GartaNiaObjectList(Of Fundamentals.Model.Agenda.AgendaMeetingMember))
         Get
             If _MeetingMemberCache Is Nothing Then
@@ -23,20 +24,24 @@ Public Class AgendaMeetingMemberCache
 
 #Region "   Public methods"
     Public Shared Sub ClearCache()
-        AgendaMeetingMemberCache._MeetingMemberCache = Nothing
+        SyncLock _CacheLock
+            AgendaMeetingMemberCache._MeetingMemberCache = Nothing
+        End SyncLock
     End Sub
 
     Public Shared Function LoadByMeetingId(provider As Provider, meetingId As Integer) As GartaNiaObjectList(Of Fundamentals.Model.Agenda.AgendaMeetingMember)
-        If MeetingMemberCache.ContainsKey(meetingId) Then
-            Return MeetingMemberCache(meetingId)
-        Else
-            Dim result As GartaNiaObjectList(Of Fundamentals.Model.Agenda.AgendaMeetingMember) = Fundamentals.Model.Agenda.AgendaMeetingMember.LoadByMeetingId(provider, meetingId)
-            ' A null load becomes a cached empty list, so a meeting without members is not queried
-            ' again until ClearCache and callers always receive a list.
-            If result Is Nothing Then result = New GartaNiaObjectList(Of Fundamentals.Model.Agenda.AgendaMeetingMember)
-            MeetingMemberCache.Add(meetingId, result)
-            Return result
-        End If
+        SyncLock _CacheLock
+            If MeetingMemberCache.ContainsKey(meetingId) Then
+                Return MeetingMemberCache(meetingId)
+            Else
+                Dim result As GartaNiaObjectList(Of Fundamentals.Model.Agenda.AgendaMeetingMember) = Fundamentals.Model.Agenda.AgendaMeetingMember.LoadByMeetingId(provider, meetingId)
+                ' A null load becomes a cached empty list, so a meeting without members is not queried
+                ' again until ClearCache and callers always receive a list.
+                If result Is Nothing Then result = New GartaNiaObjectList(Of Fundamentals.Model.Agenda.AgendaMeetingMember)
+                MeetingMemberCache.Add(meetingId, result)
+                Return result
+            End If
+        End SyncLock
     End Function
 #End Region
 End Class
