@@ -7,22 +7,25 @@ Imports GartaNia.Fundamentals.Model.AddressBook
 ''' </summary>
 Public Class ContactTypeCache
     Private Shared _ContactTypeCache As GartaNiaDictionary(Of Integer, ContactType)
+    Private Shared ReadOnly _CacheLock As New Object()
 
     ''' <summary>
     ''' Nothing results are not stored, so an unknown id is looked up again on every call.
     ''' </summary>
     Public Shared Function ContactTypeCache_LoadById(provider As Provider, ContactTypeId As Integer) As ContactType
-        If ContactTypeCache.ContainsKey(ContactTypeId) Then
-            Return ContactTypeCache(ContactTypeId)
-        Else
-            Dim returnValue = ContactType.LoadById(provider, ContactTypeId)
+        SyncLock _CacheLock
+            If ContactTypeCache.ContainsKey(ContactTypeId) Then
+                Return ContactTypeCache(ContactTypeId)
+            Else
+                Dim returnValue = ContactType.LoadById(provider, ContactTypeId)
 
-            If returnValue IsNot Nothing Then
-                ContactTypeCache.Add(returnValue.ContactTypeId, returnValue)
+                If returnValue IsNot Nothing Then
+                    ContactTypeCache.Add(returnValue.ContactTypeId, returnValue)
+                End If
+
+                Return returnValue
             End If
-
-            Return returnValue
-        End If
+        End SyncLock
     End Function
 
     Public Shared Property ContactTypeCache() As GartaNiaDictionary(Of Integer, ContactType)
@@ -43,6 +46,8 @@ Public Class ContactTypeCache
     ''' public property still points at this same, now empty, object.
     ''' </summary>
     Public Shared Sub Clear()
-        ContactTypeCache.Clear()
+        SyncLock _CacheLock
+            ContactTypeCache.Clear()
+        End SyncLock
     End Sub
 End Class
