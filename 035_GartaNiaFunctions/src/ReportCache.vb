@@ -6,6 +6,7 @@ Imports GartaNia.Fundamentals.Model.LicenseManager.Reporting
 ''' </summary>
 Public Class ReportCache
     Private Shared _ReportCache As GartaNiaDictionary(Of Integer, Report)
+    Private Shared ReadOnly _CacheLock As New Object()
 
     Public Shared Property ReportCache As GartaNiaDictionary(Of Integer, Report)
         Get
@@ -19,17 +20,21 @@ Public Class ReportCache
 
     Public Shared Sub ClearCache()
         ' The getter builds a new empty dictionary on next access.
-        _ReportCache = Nothing
+        SyncLock _CacheLock
+            _ReportCache = Nothing
+        End SyncLock
     End Sub
 
     Public Shared Function LoadReportById(provider As Provider, reportId As Integer) As Report
-        If ReportCache.ContainsKey(reportId) Then Return ReportCache(reportId)
+        SyncLock _CacheLock
+            If ReportCache.ContainsKey(reportId) Then Return ReportCache(reportId)
 
-        Dim loadedReport As Report = Report.LoadById(provider, reportId)
+            Dim loadedReport As Report = Report.LoadById(provider, reportId)
 
-        ' Nothing results are not cached, so an unknown id hits the database every time.
-        If Not IsNothing(loadedReport) Then ReportCache.Add(loadedReport.ReportId, loadedReport)
+            ' Nothing results are not cached, so an unknown id hits the database every time.
+            If Not IsNothing(loadedReport) Then ReportCache.Add(loadedReport.ReportId, loadedReport)
 
-        Return loadedReport
+            Return loadedReport
+        End SyncLock
     End Function
 End Class
