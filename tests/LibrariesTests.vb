@@ -106,11 +106,35 @@ Public Class LibrariesTests
     End Sub
 
     <Fact>
+    Public Sub AWidePictureShrinksToA96BoxInProportion()
+        Using picture As New Bitmap(200, 100), resized = GartaNia.ImageHelperFunctions.Image.ResizeImage(picture)
+            Assert.Equal(New Size(96, 48), resized.Size)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub OfflineMarksAndDayCountsFollowTheirRules()
         Assert.True(GartaNia.Functions.Offline.CanMarkOffline(GartaNia.Fundamentals.Enums.OfflineState.Offline))
         Assert.False(GartaNia.Functions.Offline.CanUnmarkOffline(GartaNia.Fundamentals.Enums.OfflineState.Offline))
         Assert.Equal(59, GartaNia.Functions.DateTimeHelper.DaysBetween(#2026-01-01#, #2026-03-01#))
         Assert.Equal(2, GartaNia.Functions.DateTimeHelper.DaysBetween(#2026-01-03 12:00#, #2026-01-02#))
+    End Sub
+
+    ''' <summary>A recurring meeting with one moved occurrence: the first event's HTML description ends at its own busy status.</summary>
+    <Fact>
+    Public Sub MeetingBodyEndsWithItsHtmlDescription()
+        Dim ics = TempFile(".ics")
+        File.WriteAllText(ics, String.Join(vbCrLf,
+            "BEGIN:VCALENDAR", "VERSION:2.0", "METHOD:REQUEST",
+            "BEGIN:VEVENT", "DESCRIPTION:Agenda\n", "DTEND;TZID=""Romance Standard Time"":20260105T110000",
+            "SUMMARY;LANGUAGE=da:Weekly meeting", "TRANSP:OPAQUE",
+            "X-ALT-DESC;FMTTYPE=text/html:<html><body><p>Agenda</p></body></html>", "X-MICROSOFT-CDO-BUSYSTATUS:BUSY", "END:VEVENT",
+            "BEGIN:VEVENT", "DESCRIPTION:Moved\n", "DTEND;TZID=""Romance Standard Time"":20260112T120000",
+            "SUMMARY;LANGUAGE=da:Weekly meeting", "TRANSP:OPAQUE",
+            "X-ALT-DESC;FMTTYPE=text/html:<html><body><p>Moved</p></body></html>", "X-MICROSOFT-CDO-BUSYSTATUS:BUSY", "END:VEVENT",
+            "END:VCALENDAR"))
+        Dim meeting As New GartaNia.Functions.IcsFile(ics)
+        Assert.Equal("Agenda", meeting.Body.Trim())
     End Sub
 
 End Class
