@@ -147,7 +147,7 @@ Public Class IconFromFile
     Private Const SHGFI_TYPENAME As Integer = &H400
 
     <DllImport("user32.dll", CharSet:=CharSet.Auto, SetLastError:=True)>
-    Private Shared Function DestroyIcon(handle As IntPtr) As Boolean
+    Friend Shared Function DestroyIcon(handle As IntPtr) As Boolean
     End Function
 
     ''' <summary>

@@ -67,8 +67,6 @@ Public Class Image
     ByRef pszPath As String, dwFileAttributes As Integer, ByRef psfi As SHFILEINFO,
     cbFileInfo As Integer, uFlags As Integer) As IntPtr
 
-    Private Declare Function DestroyIcon Lib "user32.dll" (hIcon As IntPtr) As Boolean
-
     ''' <summary>
     ''' Fits the image into 96x96 with high-quality bicubic sampling. Returns Nothing on any
     ''' failure.
@@ -825,8 +823,8 @@ Public Class Image
             SHGetFileInfo(sFileName, 0, info, Marshal.SizeOf(info), SHGFI_ICON)
             Dim myNewIcon = Icon.FromHandle(info.hIcon)
             Using iconBitmap As Bitmap = myNewIcon.ToBitmap()
-                If info.hIcon <> smallHandle Then DestroyIcon(info.hIcon)
-                DestroyIcon(smallHandle)
+                If info.hIcon <> smallHandle Then IconFromFile.DestroyIcon(info.hIcon)
+                IconFromFile.DestroyIcon(smallHandle)
                 Return ResizeImage(iconBitmap, size)
             End Using
         End If
@@ -997,7 +995,7 @@ Public Class Image
             graph.Flush()
             Dim hIcon As IntPtr = newIcon.GetHicon
             Dim result As Icon = CType(Icon.FromHandle(hIcon).Clone(), Icon)
-            DestroyIcon(hIcon)
+            IconFromFile.DestroyIcon(hIcon)
             graph.Dispose()
             newIcon.Dispose()
             Return result
@@ -1036,7 +1034,7 @@ Public Class Image
         Using bmp As New Bitmap(image)
             Dim hIcon As IntPtr = bmp.GetHicon()
             Dim result As Icon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), Icon)
-            DestroyIcon(hIcon)
+            IconFromFile.DestroyIcon(hIcon)
             Return result
         End Using
     End Function
