@@ -160,7 +160,7 @@ Partial Public Class JobHandler
         Dim parent As XElement = _Data.FindRecord("OrganizationalUnit", "id", parentId)
         unit.SetAttributeValue("path", If(parent Is Nothing, "", CStr(parent.Attribute("path")) & "\") & CStr(unit.Attribute("name")))
         Dim id As Integer = StoreRecord(unit, "id")
-        ShowAsNode("OU", id, 1, CStr(unit.Attribute("name")), parentId, If(parentId = "0", "0", "1"))
+        ShowAsNode("OU", id, 1, CStr(unit.Attribute("name")), parentId, If(parentId = "0", "0", NODETYPE_OU))
         Return id
     End Function
 

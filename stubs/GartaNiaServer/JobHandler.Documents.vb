@@ -74,7 +74,7 @@ Partial Public Class JobHandler
             file.SetAttributeValue("id", id)
             file.SetAttributeValue("guid", Guid.NewGuid().ToString())
             ' The file's organisation unit: its parent's, or the parent itself.
-            file.SetAttributeValue("ouId", If(parentType = "1", parentId, If(CStr(parent.Attribute("OUID")), "0")))
+            file.SetAttributeValue("ouId", If(parentType = NODETYPE_OU, parentId, If(CStr(parent.Attribute("OUID")), "0")))
             _Data.AddRecord(file)
             _Data.AddNode(New XElement("File", New XAttribute("id", id), New XAttribute("name", title), New XAttribute("parent", parentId),
                                        New XAttribute("parentNodeType", parentType), New XAttribute("nodeType", NODETYPE_FILE),

@@ -34,10 +34,10 @@ Partial Public Class JobHandler
         Dim kind As String
         Dim record As XElement = Nothing
         Select Case nodeType
-            Case "1"
+            Case NODETYPE_OU
                 kind = "OrganizationalUnit"
                 record = _Data.FindRecord("OrganizationalUnit", "id", CStr(node.Attribute("id")))
-            Case "2"
+            Case NODETYPE_OUFOLDER
                 kind = "OrganizationalUnitFolder"
                 record = _Data.FindRecord("OUFolder", "id", CStr(node.Attribute("id")))
             Case "3"

@@ -57,8 +57,8 @@ Partial Public Class JobHandler
                 ' name holds the name searched for and whose details hold the free text.
                 Dim preferences As XElement = If(p.ContainsKey("searchPreferences"), Unpacked(FirstObject(p("searchPreferences"))), New XElement("AddressBookSearchUserPreferences"))
                 Dim listId As String = If(CStr(preferences.Attribute("contactListId")), "-1")
-                Dim found As List(Of XElement) = {"8", "7"}.Where(Function(t) Argument(p, "tableId") = t OrElse (Argument(p, "tableId") <> "7" AndAlso Argument(p, "tableId") <> "8")).
-                    SelectMany(Function(t) _Data.Records(If(t = "8", "Company", "Person"))).
+                Dim found As List(Of XElement) = {TABLEID_COMPANY, TABLEID_PERSON}.Where(Function(t) Argument(p, "tableId") = t OrElse (Argument(p, "tableId") <> TABLEID_PERSON AndAlso Argument(p, "tableId") <> TABLEID_COMPANY)).
+                    SelectMany(Function(t) _Data.Records(If(t = TABLEID_COMPANY, "Company", "Person"))).
                     Where(Function(c) (listId.StartsWith("-") OrElse listId = "0" OrElse CStr(c.Attribute("contactTypeId")) = listId) AndAlso
                                       Matches(String.Join(" ", {"displayName", "firstName", "lastName"}.Select(Function(a) CStr(c.Attribute(a)))), CStr(preferences.Attribute("name"))) AndAlso
                                       Matches(String.Join(" ", c.Attributes().Select(Function(a) a.Value)), Argument(p, "searchFor") & " " & CStr(preferences.Attribute("freeText")))).ToList()
