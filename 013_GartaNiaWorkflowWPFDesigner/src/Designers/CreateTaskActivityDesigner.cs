@@ -52,37 +52,37 @@ namespace GartaNia.Workflow.WPFDesigner.Designers
                 Activity.ActivityData = new Workflow.ActivitiesV1.CreateTaskForUserActivityData();
             }
 
-            var tiff = new CreateTaskForUser(Context.Services.GetService<DesignerHelperService>().WorkflowVersion);
+            var view = new CreateTaskForUser(Context.Services.GetService<DesignerHelperService>().WorkflowVersion);
 
-            tiff.CheckNameDelegate = CheckActivityName;
-            tiff.ActivityName = Activity.DisplayName;
+            view.CheckNameDelegate = CheckActivityName;
+            view.ActivityName = Activity.DisplayName;
             // ToArray hands the dialog a separate array, so edits made before a cancel never reach
             // the activity.
-            tiff.ActivityLogEntries = Activity.ActivityData.ActivityLogEntries.ToArray();
-            tiff.TaskListId = Activity.ActivityData.TaskListId;
-            tiff.TaskTypeId = Activity.ActivityData.TaskTypeId;
-            tiff.Title = Activity.ActivityData.Title;
-            tiff.Subject = Activity.ActivityData.Subject;
-            tiff.StartDate = Activity.ActivityData.StartDate;
-            tiff.SendEmail = Activity.ActivityData.SendEmail;
-            tiff.DueDate = Activity.ActivityData.DueDate;
-            tiff.PublisherList = Activity.ActivityData.Users;
-            tiff.ActivityDescription = Activity.Description;
+            view.ActivityLogEntries = Activity.ActivityData.ActivityLogEntries.ToArray();
+            view.TaskListId = Activity.ActivityData.TaskListId;
+            view.TaskTypeId = Activity.ActivityData.TaskTypeId;
+            view.Title = Activity.ActivityData.Title;
+            view.Subject = Activity.ActivityData.Subject;
+            view.StartDate = Activity.ActivityData.StartDate;
+            view.SendEmail = Activity.ActivityData.SendEmail;
+            view.DueDate = Activity.ActivityData.DueDate;
+            view.PublisherList = Activity.ActivityData.Users;
+            view.ActivityDescription = Activity.Description;
 
             // Values are written back only on OK. Cancel leaves the step untouched.
-            if (tiff.ShowDialog() == DialogResult.OK)
+            if (view.ShowDialog() == DialogResult.OK)
             {
-                Activity.DisplayName = tiff.ActivityName;
-                Activity.ActivityData.ActivityLogEntries = tiff.ActivityLogEntries;
-                Activity.ActivityData.TaskListId = tiff.TaskListId;
-                Activity.ActivityData.TaskTypeId = tiff.TaskTypeId;
-                Activity.ActivityData.Title = tiff.Title;
-                Activity.ActivityData.Subject = tiff.Subject;
-                Activity.ActivityData.StartDate = tiff.StartDate;
-                Activity.ActivityData.SendEmail = tiff.SendEmail;
-                Activity.ActivityData.DueDate = tiff.DueDate;
-                Activity.ActivityData.Users = tiff.PublisherList;
-                Activity.Description = tiff.ActivityDescription;
+                Activity.DisplayName = view.ActivityName;
+                Activity.ActivityData.ActivityLogEntries = view.ActivityLogEntries;
+                Activity.ActivityData.TaskListId = view.TaskListId;
+                Activity.ActivityData.TaskTypeId = view.TaskTypeId;
+                Activity.ActivityData.Title = view.Title;
+                Activity.ActivityData.Subject = view.Subject;
+                Activity.ActivityData.StartDate = view.StartDate;
+                Activity.ActivityData.SendEmail = view.SendEmail;
+                Activity.ActivityData.DueDate = view.DueDate;
+                Activity.ActivityData.Users = view.PublisherList;
+                Activity.Description = view.ActivityDescription;
 
                 // Validates the whole workflow first, then refreshes this designer's own state.
                 Context.Services.GetService<ValidationService>().ValidateWorkflow();
