@@ -8,7 +8,7 @@ namespace GartaNia.Workflow.ActivitiesV2
         {
             // An action type of -2 means none was chosen, so the step fails validation.
             if (ActivityData == null ||
-            (int)ActivityData.ActionType == -2)
+            ActivityData.ActionType == GartaNia.Fundamentals.Enums.ActionType.NotDefined)
             {
                 metadata.AddValidationError("Please fill mandatory fields");
             }
