@@ -29,33 +29,33 @@ Public Class ZipForge
     ''' changedFileAndExtensionName. If all 1000 are taken, nothing is added and
     ''' changedFileAndExtensionName is left as it was.
     ''' </summary>
-    Private Sub CheckAndAddFileNameToList(ByRef fileNameList As List(Of String), dareFileName As String, fileExtension As String, newFileNameTemplate As String, ByRef changedFileAndExtensionName As String)
-        If Not String.IsNullOrEmpty(dareFileName) Then
+    Private Sub CheckAndAddFileNameToList(ByRef fileNameList As List(Of String), fileNameWithoutExtension As String, fileExtension As String, newFileNameTemplate As String, ByRef changedFileAndExtensionName As String)
+        If Not String.IsNullOrEmpty(fileNameWithoutExtension) Then
             If fileNameList Is Nothing Then
                 fileNameList = New List(Of String)
             End If
-            Dim dareFullName As String = String.Empty
+            Dim fullFileName As String = String.Empty
             If String.IsNullOrEmpty(fileExtension) Then
-                dareFullName = dareFileName
+                fullFileName = fileNameWithoutExtension
             Else
                 ' Accepts the extension with or without its leading dot, since
                 ' Path.GetExtension returns it with the dot.
                 If fileExtension.StartsWith(".") Then
-                    dareFullName = dareFileName & fileExtension
+                    fullFileName = fileNameWithoutExtension & fileExtension
                 Else
-                    dareFullName = dareFileName & "." & fileExtension
+                    fullFileName = fileNameWithoutExtension & "." & fileExtension
                 End If
             End If
             ' This is an exact, case-sensitive match, so "A.txt" and "a.txt" count as
             ' different names.
-            If fileNameList.Contains(dareFullName) Then
+            If fileNameList.Contains(fullFileName) Then
                 For copyNumber As Integer = 1 To 1000
-                    Dim dareName As String = String.Empty
+                    Dim copyName As String = String.Empty
                     Try
-                        dareName = String.Format(newFileNameTemplate, copyNumber) & " " & dareFullName
-                        If Not fileNameList.Contains(dareName) Then
-                            fileNameList.Add(dareName)
-                            changedFileAndExtensionName = dareName
+                        copyName = String.Format(newFileNameTemplate, copyNumber) & " " & fullFileName
+                        If Not fileNameList.Contains(copyName) Then
+                            fileNameList.Add(copyName)
+                            changedFileAndExtensionName = copyName
                             Exit For
                         End If
                     Catch ex As Exception
@@ -63,7 +63,7 @@ Public Class ZipForge
                     End Try
                 Next
             Else
-                fileNameList.Add(dareFullName)
+                fileNameList.Add(fullFileName)
             End If
         End If
     End Sub
@@ -120,12 +120,12 @@ Public Class ZipForge
             Dim fileName As String = Path.GetFileName(documentPath)
             If Not String.IsNullOrEmpty(fileName) Then
                 Dim changedFileAndExtensionName As String = String.Empty
-                Dim dareFileName As String = String.Empty
+                Dim fileNameWithoutExtension As String = String.Empty
                 Dim fileExtension As String = String.Empty
                 Try
-                    dareFileName = Path.GetFileNameWithoutExtension(fileName)
+                    fileNameWithoutExtension = Path.GetFileNameWithoutExtension(fileName)
                     fileExtension = Path.GetExtension(fileName)
-                    CheckAndAddFileNameToList(copyNameList, dareFileName, fileExtension, copyNumberTemplate, changedFileAndExtensionName)
+                    CheckAndAddFileNameToList(copyNameList, fileNameWithoutExtension, fileExtension, copyNumberTemplate, changedFileAndExtensionName)
                     If Not String.IsNullOrEmpty(changedFileAndExtensionName) Then
                         Dim changedPath As String = Path.Combine(Path.GetDirectoryName(documentPath), changedFileAndExtensionName)
                         IO.File.Move(documentPath, Path.Combine(Path.GetDirectoryName(documentPath), changedFileAndExtensionName))
