@@ -153,7 +153,7 @@ Public Class ManagementStudio
             'this is the correct dll, but does not contain Version=1.0.4974.30899, Culture=neutral and PublicKeyToken but we do not need this
             'we extract the name (the first part of the string until the first ",") and add .dll at the end to make it e.g. Workflow_Functions_Vd40f27002ed644f.dll
 
-            Dim fileviceName As String =
+            Dim assemblyFileName As String =
                     args.Name.Split(New String() {","}, StringSplitOptions.RemoveEmptyEntries)(0) +
                     ".dll"
 
@@ -161,7 +161,7 @@ Public Class ManagementStudio
             Dim path As String = System.IO.Path.Combine(
                    GartaNiaEnvironments.GetInstance().
                                         GetGartaNiaInstanceDataPath(GartaNiaDataFolder.Workflows),
-                   fileviceName
+                   assemblyFileName
                     )
             If path IsNot Nothing AndAlso path.Trim() <> "" Then
                 'if the file is founbd at this path, we return it = Done
@@ -172,7 +172,7 @@ Public Class ManagementStudio
                     ' The file is not in the workflows folder yet. After asking for it by its
                     ' published file name, the path is checked again, so the assembly is loaded
                     ' only if the file now exists.
-                    SharedControls.LoadWorkflow.LoadWorkflowAssemblyByPublishedFileName(fileviceName)
+                    SharedControls.LoadWorkflow.LoadWorkflowAssemblyByPublishedFileName(assemblyFileName)
                     If File.Exists(path) Then
                         Return Reflection.Assembly.LoadFile(path)
                     End If
