@@ -363,14 +363,14 @@ Public Class RelativePath
 					Me.SelectedNode = Fundamentals.Model.Nodes.File.Create(File)
 				End If
 			Case Fundamentals.Enums.NodeType.FileFolder
-				Dim oFunction As Fundamentals.Model.FileFolder = Fundamentals.Model.FileFolder.LoadById(My.Application.Provider, id, False)
-				If oFunction IsNot Nothing Then
-					Me.SelectedNode = Fundamentals.Model.Nodes.FileFolder.Create(oFunction)
+				Dim oFileFolder As Fundamentals.Model.FileFolder = Fundamentals.Model.FileFolder.LoadById(My.Application.Provider, id, False)
+				If oFileFolder IsNot Nothing Then
+					Me.SelectedNode = Fundamentals.Model.Nodes.FileFolder.Create(oFileFolder)
 				End If
 			Case Fundamentals.Enums.NodeType.OUnit
-				Dim oBelowTypical As Fundamentals.Model.OrganizationalUnit = Fundamentals.Model.OrganizationalUnit.LoadById(My.Application.Provider, id, False)
-				If oBelowTypical IsNot Nothing Then
-					Me.SelectedNode = Fundamentals.Model.Nodes.OU.Create(oBelowTypical)
+				Dim oOU As Fundamentals.Model.OrganizationalUnit = Fundamentals.Model.OrganizationalUnit.LoadById(My.Application.Provider, id, False)
+				If oOU IsNot Nothing Then
+					Me.SelectedNode = Fundamentals.Model.Nodes.OU.Create(oOU)
 				End If
 			Case Fundamentals.Enums.NodeType.OUnitFolder
 				Dim oFolder As Fundamentals.Model.OUFolder = Fundamentals.Model.OUFolder.LoadById(My.Application.Provider, id, False)
