@@ -11,7 +11,7 @@ Public Class CustomFieldsCache
     Private Shared _CustomFieldsCache As Dictionary(Of Integer, GartaNiaDictionary(Of String, Fundamentals.Model.MetaForms.Field))
     Private Shared ReadOnly _CacheLock As New Object()
 
-    Private Shared ReadOnly Property gv As Dictionary(Of Integer, GartaNiaDictionary(Of String, Fundamentals.Model.MetaForms.Field))
+    Private Shared ReadOnly Property AllCustomFields As Dictionary(Of Integer, GartaNiaDictionary(Of String, Fundamentals.Model.MetaForms.Field))
         Get
             ' Created on first access, and again after ClearCache, so callers never see a
             ' Nothing dictionary.
@@ -34,10 +34,10 @@ Public Class CustomFieldsCache
             ' MetaFormCache is used only after this lock is released, as MetaFormCache.MetaForm
             ' holds its own lock while it calls CustomFieldsWithoutLoad.
             SyncLock _CacheLock
-                If gv.ContainsKey(formId) Then Return gv.Item(formId)
+                If AllCustomFields.ContainsKey(formId) Then Return AllCustomFields.Item(formId)
 
                 fieldsDictionary = Fundamentals.Model.MetaForms.Field.LoadByFormIdToDictionary(provider, formId)
-                gv.Add(formId, fieldsDictionary)
+                AllCustomFields.Add(formId, fieldsDictionary)
             End SyncLock
 
             ' The fields are copied into the form's MetaFormCache entry only if that form
@@ -62,8 +62,8 @@ Public Class CustomFieldsCache
     ''' </summary>
     Public Shared Property CustomFieldsWithoutLoad(formId As Integer) As GartaNiaDictionary(Of String, Fundamentals.Model.MetaForms.Field)
         Get
-            If gv.ContainsKey(formId) Then
-                Return gv.Item(formId)
+            If AllCustomFields.ContainsKey(formId) Then
+                Return AllCustomFields.Item(formId)
             Else
                 Return Nothing
             End If
