@@ -103,7 +103,7 @@ Public Class FileUploadInfo
         ' -1 marks "not chosen yet". The UpdateVersionType getter and the
         ' DocumentVersionUpdateInfo setter only pick a type while this marker is still in
         ' place.
-        _UpdateVersionType = CType(-1, UpdateVersionType)
+        _UpdateVersionType = GartaNia.Fundamentals.Enums.UpdateVersionType.Unknown
         _DocumentVersionUpdateInfo = documentVersionUpdateInfo
         If basePath IsNot Nothing Then
             ' The check ignores case under the current culture, so "C:\Base" matches
@@ -371,7 +371,7 @@ Public Class FileUploadInfo
             ' published over draft over a new document. For a new document the marker stays,
             ' and the getter later resolves it to AsNewDocument. Setting this does not
             ' recompute the version numbers.
-            If IsExistingDocument AndAlso _UpdateVersionType = CType(-1, UpdateVersionType) Then
+            If IsExistingDocument AndAlso _UpdateVersionType = GartaNia.Fundamentals.Enums.UpdateVersionType.Unknown Then
                 If DocumentVersionUpdateInfo.PublishDocumentPermission Then
                     _UpdateVersionType = GartaNia.Fundamentals.Enums.UpdateVersionType.PublishVersion
                 ElseIf DocumentVersionUpdateInfo.DraftDocumentPermission Then
@@ -388,7 +388,7 @@ Public Class FileUploadInfo
             ' The getter stores what it resolves, so the first read fixes the type and later
             ' changes to the update info no longer alter it. With no update info it returns
             ' the -1 marker unchanged.
-            If _UpdateVersionType = CType(-1, UpdateVersionType) AndAlso DocumentVersionUpdateInfo IsNot Nothing Then
+            If _UpdateVersionType = GartaNia.Fundamentals.Enums.UpdateVersionType.Unknown AndAlso DocumentVersionUpdateInfo IsNot Nothing Then
 
                 If IsExistingDocument Then
 
