@@ -62,7 +62,7 @@ Public Class PublisherSelector
     ''' <summary>
     ''' The constructor and the setter copy this value to UserGroupControl.
     ''' </summary>
-    Private _TypeOpenParentForm As OpenFormMode = CType(128, OpenFormMode)
+    Private _TypeOpenParentForm As OpenFormMode = OpenFormMode.GetDataFromParent
     ''' <summary>Initializes a new instance of the <see cref="PublisherSelector"/> class.</summary>
     Public Sub New()
         ' This call is required by the Windows Form Designer.
