@@ -170,21 +170,21 @@ Public Class AgendaMergeFunctions
         ' outside every range is never returned. None collects only the first three ranges.
         If agendaMergeTemplateType = AgendaMergeTemplateType.Agenda OrElse agendaMergeTemplateType = AgendaMergeTemplateType.None Then
             For count = 1001 To 1998
-                If [Enum].IsDefined(GetType(AgendaMergeField), CInt(count)) Then
+                If [Enum].IsDefined(GetType(AgendaMergeField), count) Then
                     retVal.Add(CType(count, AgendaMergeField))
                 End If
             Next
         End If
         If agendaMergeTemplateType = AgendaMergeTemplateType.AgendaItems OrElse agendaMergeTemplateType = AgendaMergeTemplateType.None Then
             For count = 2001 To 2998
-                If [Enum].IsDefined(GetType(AgendaMergeField), CInt(count)) Then
+                If [Enum].IsDefined(GetType(AgendaMergeField), count) Then
                     retVal.Add(CType(count, AgendaMergeField))
                 End If
             Next
         End If
         If agendaMergeTemplateType = AgendaMergeTemplateType.AgendaDecisionMakingTable OrElse agendaMergeTemplateType = AgendaMergeTemplateType.None Then
             For count = 3001 To 3998
-                If [Enum].IsDefined(GetType(AgendaMergeField), CInt(count)) Then
+                If [Enum].IsDefined(GetType(AgendaMergeField), count) Then
                     retVal.Add(CType(count, AgendaMergeField))
                 End If
             Next
@@ -193,14 +193,14 @@ Public Class AgendaMergeFunctions
         ' asked for, never for None.
         If agendaMergeTemplateType = AgendaMergeTemplateType.AgendaDecisionMakingFollowUPCommitteeTable Then
             For count = 4001 To 4998
-                If [Enum].IsDefined(GetType(AgendaMergeField), CInt(count)) Then
+                If [Enum].IsDefined(GetType(AgendaMergeField), count) Then
                     retVal.Add(CType(count, AgendaMergeField))
                 End If
             Next
         End If
         If agendaMergeTemplateType = AgendaMergeTemplateType.AgendaExternalMeeting Then
             For count = 5001 To 5998
-                If [Enum].IsDefined(GetType(AgendaMergeField), CInt(count)) Then
+                If [Enum].IsDefined(GetType(AgendaMergeField), count) Then
                     retVal.Add(CType(count, AgendaMergeField))
                 End If
             Next
