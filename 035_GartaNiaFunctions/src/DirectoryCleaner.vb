@@ -85,8 +85,7 @@ Public NotInheritable Class DirectoryCleaner
 
     Private Shared Function HasOfficeLockFiles(dir As String) As Boolean
         Try
-            Dim any = Directory.EnumerateFiles(dir, "~$*", SearchOption.TopDirectoryOnly).Any()
-            Return any
+            Return Directory.EnumerateFiles(dir, "~$*", SearchOption.TopDirectoryOnly).Any()
         Catch
             Return False
         End Try
