@@ -171,9 +171,9 @@ Namespace Workflow.ActivitiesV1.UITypeEditors.Common
         End Function
 
         Public Overridable Shadows Function Equals(ByVal obj As String) As Boolean
-            Dim dNote = GartaNiaDate.FromXMLString(obj)
+            Dim otherDate = GartaNiaDate.FromXMLString(obj)
 
-            Return Me.Equals(dNote)
+            Return Me.Equals(otherDate)
         End Function
         ''' <summary>
         ''' VB string equality treats Nothing and an empty Value as equal.
