@@ -26,7 +26,7 @@ Partial Public Class AddinModule
 
         ' Clicks are ignored entirely when CheckServerVersion returns False.
         If InteropInstance.CheckServerVersion Then
-            Dim care = InteropInstance.IsLoginModeConfigured
+            Dim loginModeConfigured = InteropInstance.IsLoginModeConfigured
             NeedRefreshMruCashe = True
             Try
                 '------------------------------------------------------------------

@@ -1257,7 +1257,7 @@ Partial Public Class OutlookMail
     Public Shared Function GetEmailKey(outlookApplication As Outlook.Application, senderEmailAddress As String, isSent As Boolean, recipients As List(Of Common.OutlookRecipient), subject As String, sentDate As Date) As Fundamentals.Model.GartaNiaObjectList(Of String)
 
         Dim newEmailKey = New Fundamentals.Model.GartaNiaObjectList(Of String)
-        Dim lowerUnctuous As String = String.Empty
+        Dim emailKeyPrefix As String = String.Empty
         Dim mailItem As Outlook.MailItem = Nothing
         Try
             Dim senderEmail As String = ""
@@ -1282,20 +1282,20 @@ Partial Public Class OutlookMail
             If String.IsNullOrEmpty(senderEmail) Then
                 senderEmail = String.Empty
             End If
-            lowerUnctuous &= senderEmail.Trim & ";"
+            emailKeyPrefix &= senderEmail.Trim & ";"
 
             If recipients IsNot Nothing AndAlso recipients.Count > 0 Then
 
                 For i2 As Integer = 0 To recipients.Count - 1
                     Dim recip = recipients.Item(i2)
                     If recip.Type <> Outlook.OlMailRecipientType.olBCC Then
-                        lowerUnctuous &= recip.ParsedAddress & ","
+                        emailKeyPrefix &= recip.ParsedAddress & ","
                     End If
                 Next
             End If
 
-            lowerUnctuous &= ";"
-            lowerUnctuous &= subject & ";"
+            emailKeyPrefix &= ";"
+            emailKeyPrefix &= subject & ";"
 
             ' Example: 10:07:42 gives 10 minutes in the rounded key. So 10:07:42 and 10:09:59
             ' share the old-style key, and 10:10:00 stays at 10:10.
@@ -1311,8 +1311,8 @@ Partial Public Class OutlookMail
             ' every locale.
             Dim sentDateFromOA As New Date(sentDate.Year, sentDate.Month, sentDate.Day, sentDate.Hour, sentDate.Minute, sentDate.Second, 0, DateTimeKind.Utc)
             sentDate = New Date(sentDate.Year, sentDate.Month, sentDate.Day, sentDate.Hour, minutes, 0, 0, DateTimeKind.Utc)
-            newEmailKey.Add($"{lowerUnctuous}{sentDateFromOA.ToOADate.ToString.Replace(",", ".").ToLower}") 'New Version 22.1
-            newEmailKey.Add($"{lowerUnctuous}{sentDate.ToOADate.ToString.Replace(",", ".").ToLower}")
+            newEmailKey.Add($"{emailKeyPrefix}{sentDateFromOA.ToOADate.ToString.Replace(",", ".").ToLower}") 'New Version 22.1
+            newEmailKey.Add($"{emailKeyPrefix}{sentDate.ToOADate.ToString.Replace(",", ".").ToLower}")
             MyApplication.Track($"OutlookMail.GetEmailKey - EmailKeyNewStyle = {newEmailKey(0)}, EmailKeyOldStyle = {newEmailKey(1)}")
 
         Catch ex As Exception

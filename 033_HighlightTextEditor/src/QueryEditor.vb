@@ -205,11 +205,11 @@ Public Class QueryEditor
             Dim listWidth As Integer = 200
             Dim componentName As String
 
-            Dim tipous As New ToolTip
-            tipous.AutoPopDelay = 5000
-            tipous.InitialDelay = 1000
-            tipous.ReshowDelay = 500
-            tipous.ShowAlways = True
+            Dim toolTip As New ToolTip
+            toolTip.AutoPopDelay = 5000
+            toolTip.InitialDelay = 1000
+            toolTip.ReshowDelay = 500
+            toolTip.ShowAlways = True
 
             Me.DeterminePositions()
 
@@ -286,7 +286,7 @@ Public Class QueryEditor
         Catch ex As Exception
             ' Every failure here, including a delimiter list that was never built, is swallowed,
             ' so the key press still finishes.
-            Dim sulk As String = ex.Message
+            Dim errorMessage As String = ex.Message
         End Try
 
     End Sub

@@ -368,9 +368,9 @@ Public Class RelativePath
 					Me.SelectedNode = Fundamentals.Model.Nodes.FileFolder.Create(oFunction)
 				End If
 			Case Fundamentals.Enums.NodeType.OUnit
-				Dim oBelowTypical As Fundamentals.Model.OrganizationalUnit = Fundamentals.Model.OrganizationalUnit.LoadById(My.Application.Provider, id, False)
-				If oBelowTypical IsNot Nothing Then
-					Me.SelectedNode = Fundamentals.Model.Nodes.OU.Create(oBelowTypical)
+				Dim organizationalUnit As Fundamentals.Model.OrganizationalUnit = Fundamentals.Model.OrganizationalUnit.LoadById(My.Application.Provider, id, False)
+				If organizationalUnit IsNot Nothing Then
+					Me.SelectedNode = Fundamentals.Model.Nodes.OU.Create(organizationalUnit)
 				End If
 			Case Fundamentals.Enums.NodeType.OUnitFolder
 				Dim oFolder As Fundamentals.Model.OUFolder = Fundamentals.Model.OUFolder.LoadById(My.Application.Provider, id, False)

@@ -148,8 +148,8 @@ Public Class ExecuteSql
     Private Sub EditConnectionButtonX_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles EditConnectionButtonX.Click
         If ConnectionsComboBoxEx.SelectedItem IsNot Nothing Then
 
-            Dim dentProjSummary As DatabaseConnection = ConnectionsComboBoxEx.SelectedItem
-            Dim objectEditFieldContainer = New GartaNia.Client.UserInterface.DatabaseConnection.DatabaseConnectionEditField(dentProjSummary)
+            Dim connection As DatabaseConnection = ConnectionsComboBoxEx.SelectedItem
+            Dim objectEditFieldContainer = New GartaNia.Client.UserInterface.DatabaseConnection.DatabaseConnectionEditField(connection)
             ' A fresh GUID gives every opening its own tab identification.
             Dim tabIdentification = "DatabaseConnection" + System.Guid.NewGuid().ToString()
             GartaNia.Client.Common.MyApplication.OpenGartaniaObjectDocument(tabIdentification, objectEditFieldContainer, _
@@ -160,8 +160,8 @@ Public Class ExecuteSql
     End Sub
 
     Private Sub AddConnectionButtonX_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AddConnectionButtonX.Click
-        Dim dentProjSummary As DatabaseConnection = DatabaseConnection.Create(Client.Common.MyApplication.Provider)
-        Dim objectEditFieldContainer = New GartaNia.Client.UserInterface.DatabaseConnection.DatabaseConnectionEditField(dentProjSummary)
+        Dim connection As DatabaseConnection = DatabaseConnection.Create(Client.Common.MyApplication.Provider)
+        Dim objectEditFieldContainer = New GartaNia.Client.UserInterface.DatabaseConnection.DatabaseConnectionEditField(connection)
         Dim tabIdentification = "DatabaseConnection" + System.Guid.NewGuid().ToString()
         If GartaNia.Client.Common.MyApplication.OpenGartaniaObjectDocument(tabIdentification, objectEditFieldContainer, _
                                                                         LabelBase.GetLabel("@General_EditDatabaseConnection"), Me, _
@@ -169,7 +169,7 @@ Public Class ExecuteSql
                                                                         Nothing, Nothing, False, Nothing, Nothing, Nothing) = Windows.Forms.DialogResult.OK Then
             ' The new connection joins the list only when the editor returns OK. A cancelled
             ' creation is dropped.
-            PredefinedConnection.Add(dentProjSummary)
+            PredefinedConnection.Add(connection)
             UpdateConnectionPreview()
         End If
 
