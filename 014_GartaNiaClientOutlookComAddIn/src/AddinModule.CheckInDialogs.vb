@@ -220,7 +220,7 @@ Partial Public Class AddinModule
                 AndAlso InteropInstance.OpenedDocuments.ContainsKey(sourcePath.ToLower()) Then
                 Dim doc As Fundamentals.Model.Document = InteropInstance.OpenedDocuments.Item(sourcePath.ToLower)
                 Dim act As New DocumentAction(Nothing)
-                act.Job = 10022001
+                act.Job = Job.DocumentAction_CheckIn
                 act.Document = doc
                 'Call Action in the same thread
                 Call New ActionModel.Action(act).Execute()

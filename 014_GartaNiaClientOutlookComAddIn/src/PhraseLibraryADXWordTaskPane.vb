@@ -70,7 +70,7 @@ Public Class PhraseLibraryADXWordTaskPane
         End If
 
         ' A merge type of 0 is refused before Word is touched.
-        If phrase.PhraseMergeType = 0 Then
+        If phrase.PhraseMergeType = Document.PhraseMergeTypeEnum.NoMerge Then
             MsgBox(Label.GetLabel("@PL_PheaseCannotBeMerge"), MsgBoxStyle.OkOnly, "GartaNia")
             Exit Sub
         End If

@@ -138,8 +138,8 @@ End Property
     Public Property Image_32x32 As Bitmap
     Public Property Image_16x16 As Bitmap
     Public Property DocumentId As Integer
-    Public Property OneDriveStatus As OneDriveDocumentStatus = -1
-    Public Property OneDriveDocumentEditingStatus As OneDriveDocumentEditingStatus = 0
+    Public Property OneDriveStatus As OneDriveDocumentStatus = OneDriveDocumentStatus.Unknown
+    Public Property OneDriveDocumentEditingStatus As OneDriveDocumentEditingStatus = OneDriveDocumentEditingStatus.NotEdited
     Public Property OneDriveStatusImage As Bitmap
     Public Property OneDriveEditingStatusImage As Bitmap
     Public Property UpdateResult As ImportResult

@@ -501,7 +501,7 @@ Public Partial Class WorkflowConditionGenerator
 
         ' Table id 44 uses the workflow property menu instead of the field menu. FixLeftCondition
         ' tests the same id, and the two must stay in step.
-        If objectTableId = 44 Then
+        If objectTableId = TableId.Workflow Then
             'Workflow property
             Me.WorkflowPropetyContextMenuStrip.Show(Me.DataGridViewX, GetStartPoint(e))
         Else
@@ -1299,7 +1299,7 @@ Public Partial Class WorkflowConditionGenerator
         ' Object type 44 accepts only fields with BaseFieldType.Workflow; any other object type
         ' accepts only fields whose TypeMember is -1. A mismatching field clears every later cell,
         ' which keeps the rule that a filled cell implies the cells before it are filled.
-        If objectTableId = 44 Then
+        If objectTableId = TableId.Workflow Then
 
             If value IsNot Nothing AndAlso Not value.BaseFieldType = BaseFieldType.Workflow Then
                 isDirty = True
