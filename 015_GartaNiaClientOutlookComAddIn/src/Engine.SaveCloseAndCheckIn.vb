@@ -147,8 +147,7 @@ Partial Public Class Engine
         Dim isCheckedOut As Boolean = False
         If IsDocumentOpenedFromGartania(hostType, documentId, isCheckedOut, True) Then
             If documentId <> 0 Then
-                Dim loadedDocument = GartaNia.Fundamentals.Model.Document.LoadById(Provider, documentId, False, False, False, False, False, False, False)
-                Return loadedDocument
+                Return GartaNia.Fundamentals.Model.Document.LoadById(Provider, documentId, False, False, False, False, False, False, False)
             End If
         End If
         Return Nothing

@@ -38,8 +38,7 @@ Public Class ExecutionTimeEvaluator
     Public ReadOnly Property FirstItemOfCurrentStep() As Integer
         Get
             ' Step 3 with PackageSize 10 starts at item 21.
-            Dim firstItem = (CurrentStep - 1) * PackageSize + 1
-            Return firstItem
+            Return (CurrentStep - 1) * PackageSize + 1
         End Get
     End Property
     Public ReadOnly Property LastItemOfCurrentStep() As Integer

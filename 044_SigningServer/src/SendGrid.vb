@@ -32,8 +32,7 @@ Public Class SendGrid
         }
         ' The event is wrapped in a list, because the events endpoint takes a JSON array of
         ' events.
-        Dim jsonString = json.JsonConvert.SerializeObject(New List(Of Object) From {eventEntity}, SerializerSettings)
-        Return jsonString
+        Return json.JsonConvert.SerializeObject(New List(Of Object) From {eventEntity}, SerializerSettings)
     End Function
 
 End Class

@@ -28,8 +28,7 @@ Public Class Signer
   ''' </summary>
   Public Shared Function LoadSignerById(ByVal provider As Provider, ByVal signerId As Guid, ByVal parentEnvelopeSigningType As SigningType) As SignerDomain
     Dim signerEntity As SignerEntity = GetSignerEntity(signerId)
-    Dim signer As SignerDomain = ConvertSignerEntityToSigner(provider, signerEntity, parentEnvelopeSigningType)
-    Return signer
+    Return ConvertSignerEntityToSigner(provider, signerEntity, parentEnvelopeSigningType)
   End Function
 
   Public Shared Function LoadSignerList(ByVal provider As Provider, ByVal parentEnvelopeSigningType As SigningType) As SignerListDomain

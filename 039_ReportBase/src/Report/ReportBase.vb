@@ -446,13 +446,11 @@ Namespace Report
         End Function
 
         Private Function CreateTableMargin() As MarginInfo
-            Dim margin As MarginInfo = New MarginInfo() With {.Top = 3, .Left = 3, .Right = 3, .Bottom = 3}
-            Return margin
+            Return New MarginInfo() With {.Top = 3, .Left = 3, .Right = 3, .Bottom = 3}
         End Function
 
         Private Function CreateZeroMargin() As MarginInfo
-            Dim margin As MarginInfo = New MarginInfo() With {.Top = 0, .Left = 0, .Right = 0, .Bottom = 0}
-            Return margin
+            Return New MarginInfo() With {.Top = 0, .Left = 0, .Right = 0, .Bottom = 0}
         End Function
 
         Protected Function CreateRow(ByVal table As Table) As Row
