@@ -161,15 +161,15 @@ Partial Public Class AddinModule
 				Dim Extension As String = System.IO.Path.GetExtension(activePath)
 				Dim IsEditable As Boolean = Fundamentals.Model.DocumentExtension.IsExtensionInGroup(Extension.ToLower(), Fundamentals.Model.DocumentExtension.ExtensionGroup.OpenXML) OrElse
 											Fundamentals.Model.DocumentExtension.IsExtensionInGroup(Extension.ToLower(), Fundamentals.Model.DocumentExtension.ExtensionGroup.BasicEditableTypes)
-				Dim isOpenedFromGartaNia As Integer = 0
+				Dim documentId As Integer = 0
 				Dim readExistDocument As Boolean = False
-				' isOpenedFromGartaNia is later used as the document id for the read-mode
+				' documentId is later used as the document id for the read-mode
 				' version entry.
-				Dim fromGartaNia As Boolean = InteropInstance.IsDocumentOpenedFromGartania(HostType, isOpenedFromGartaNia, readExistDocument, True)
+				Dim fromGartaNia As Boolean = InteropInstance.IsDocumentOpenedFromGartania(HostType, documentId, readExistDocument, True)
 				SwitchToEditVisible = IsEditable AndAlso fromGartaNia AndAlso (Not readExistDocument)
 
 				If SwitchToEditVisible Then
-					AddCurrentVersionByPath(isOpenedFromGartaNia, activePath)
+					AddCurrentVersionByPath(documentId, activePath)
 				End If
 
 				' This sets the shared Save button caption as a side effect, whichever
@@ -179,7 +179,7 @@ Partial Public Class AddinModule
 				If IsEditable Then
 					' This is a second query with the last argument False. If it reports the
 					' file as not opened from GartaNia, the save-copy button is hidden.
-					If fromGartaNia AndAlso Not InteropInstance.IsDocumentOpenedFromGartania(HostType, isOpenedFromGartaNia, readExistDocument, False) Then
+					If fromGartaNia AndAlso Not InteropInstance.IsDocumentOpenedFromGartania(HostType, documentId, readExistDocument, False) Then
 						SaveInGartaniaVisible = False
 					End If
 				End If

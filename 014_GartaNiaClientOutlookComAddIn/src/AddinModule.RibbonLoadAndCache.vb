@@ -189,7 +189,7 @@ Partial Public Class AddinModule
                             ' This could depend from other exeption which had occurred just before open the book, so the Excel application is under proces.
                             ' Changing the culture info to excel .
                             Dim langSettings As LanguageSettings = Nothing
-                            Dim Executioncycles As Excel.Workbooks = Nothing
+                            Dim workbooks As Excel.Workbooks = Nothing
                             Dim ActWorkbook As Excel.Workbook = Nothing
                             Try
                                 langSettings = ExcelApp.LanguageSettings
@@ -200,10 +200,10 @@ Partial Public Class AddinModule
                                 Dim newCult As New Globalization.CultureInfo(ExcelApp.LanguageSettings.LanguageID(MsoAppLanguageID.msoLanguageIDUI))
                                 Track("System.Threading.Thread.CurrentThread.CurrentCulture = NewCulture")
                                 System.Threading.Thread.CurrentThread.CurrentCulture = newCult
-                                Executioncycles = ExcelApp.Workbooks
+                                workbooks = ExcelApp.Workbooks
                                 ActWorkbook = ExcelApp.ActiveWorkbook
 
-                                If Executioncycles.Count > 0 Then
+                                If workbooks.Count > 0 Then
                                     If ActWorkbook IsNot Nothing Then
 
                                         ' An empty Path means the workbook has never been saved.
@@ -213,15 +213,15 @@ Partial Public Class AddinModule
 
                                         currentDocumentPath = CheckOutPathConverter.NormalizeOfficeDocumentPath(ActWorkbook.Path, ActWorkbook.Name)
 
-                                        Dim wasClosedSheet As Boolean = ActWorkbook.ReadOnly
+                                        Dim isReadOnly As Boolean = ActWorkbook.ReadOnly
 
-                                        If wasClosedSheet Then
+                                        If isReadOnly Then
                                             Track("SaveToDNButton.Caption = Label.GetLabel(""@General_SaveCopyinGartaNia"")")
                                         Else
                                             Track("SaveToDNButton.Caption = Label.GetLabel(""@outlookwizard_saveingartania"")")
                                         End If
                                         CheckSwitchToEditModeState(currentDocumentPath)
-                                        Me.DefineRibbonButtons(wasClosedSheet, currentDocumentPath)
+                                        Me.DefineRibbonButtons(isReadOnly, currentDocumentPath)
                                     End If
                                 End If
                                 Track("System.Threading.Thread.CurrentThread.CurrentCulture = OldCulture")
@@ -232,8 +232,8 @@ Partial Public Class AddinModule
                                 ' Each COM reference taken above is released here, even when
                                 ' reading the workbook throws. ActiveWorkbook can be Nothing even
                                 ' when Workbooks.Count > 0.
-                                If Executioncycles IsNot Nothing Then
-                                    Marshal.ReleaseComObject(Executioncycles)
+                                If workbooks IsNot Nothing Then
+                                    Marshal.ReleaseComObject(workbooks)
                                 End If
                                 If ActWorkbook IsNot Nothing Then
                                     Marshal.ReleaseComObject(ActWorkbook)
@@ -282,14 +282,14 @@ Partial Public Class AddinModule
                                             ' ReadOnly is an MsoTriState and msoTrue is -1, not 1.
                                             ' Comparing with zero, rather than with True, treats
                                             ' any non-zero state as read-only.
-                                            Dim wasClosedSheet As MsoTriState = PowerPointApp.ActivePresentation.ReadOnly
-                                            If wasClosedSheet <> 0 Then
+                                            Dim isReadOnly As MsoTriState = PowerPointApp.ActivePresentation.ReadOnly
+                                            If isReadOnly <> 0 Then
                                                 Track("PP. SaveToDNButton.Caption = General_SaveCopyinGartaNia")
                                             Else
                                                 Track("PP. SaveToDNButton.Caption = outlookwizard_saveingartania")
                                             End If
                                             CheckSwitchToEditModeState(currentDocumentPath)
-                                            Me.DefineRibbonButtons(wasClosedSheet <> 0, currentDocumentPath)
+                                            Me.DefineRibbonButtons(isReadOnly <> 0, currentDocumentPath)
                                         End If
                                     End If
                                     succeeded = True
