@@ -358,11 +358,11 @@ Partial Public Class Engine
     ''' store.
     ''' </summary>
     Public Sub DocumentSilentCheckInForPdf(document As GartaNia.Fundamentals.Model.Document, actionType As Enums.ActionType, finishEditingMode As DocumentFinishEditingMode)
-        Dim extractedText As String
+        Dim feedBack As String
         document.CheckIn("", actionType, False,
                          DocumentVersionLogAction.CreateVersion,
                          Globalization.CultureInfo.CurrentCulture.Name,
-                         MyApplication.Provider.UserId, 0, extractedText, True)
+                         MyApplication.Provider.UserId, 0, feedBack, True)
     End Sub
 
     ''' <summary>
@@ -412,12 +412,12 @@ Partial Public Class Engine
                 End If
 
 
-                Dim extractedText As String
+                Dim feedBack As String
                 ' A positive entry id means a new version was created.
                 Dim entryId As Integer = loadedDocument.CheckIn("", actionType, False,
                                                           DocumentVersionLogAction.CreateVersion,
                                                           Globalization.CultureInfo.CurrentCulture.Name,
-                                                          MyApplication.Provider.UserId, 0, extractedText, True)
+                                                          MyApplication.Provider.UserId, 0, feedBack, True)
                 If entryId > 0 Then
                     ' With ContinueCheckOut the document stays open and editing continues on the
                     ' corrected path, so nothing is deleted.
