@@ -177,9 +177,9 @@ Namespace Report
                 End If
 
                 'lastediteddate
-                Dim closeToOrIsOvertime As Boolean
+                Dim usePrepositionWithDate As Boolean
                 ' Formatted in the current user's language.
-                Dim editedDate As String = DateTime.FormatForStartPage(noteItem.Edited_LocalTime, CType(Provider.CurrentUser.Language, Languages), False, True, False, closeToOrIsOvertime, True)
+                Dim editedDate As String = DateTime.FormatForStartPage(noteItem.Edited_LocalTime, CType(Provider.CurrentUser.Language, Languages), False, True, False, usePrepositionWithDate, True)
                 CreateTextCell(row, editedDate, Nothing, 10.0F, False, False, Aspose.Pdf.HorizontalAlignment.Left, Nothing)
 
                 'lasteditedby

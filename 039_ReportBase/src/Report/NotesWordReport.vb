@@ -405,10 +405,10 @@ Namespace Report
                         ' date, are not bold.
                         wordDocBuilder.Font.Bold = False
                         wordDocBuilder.InsertCell()
-                        Dim isDaylightSavingTime As Boolean
+                        Dim usePrepositionWithDate As Boolean
                         ' This uses Provider.CurrentUser's language. If there is no current user,
                         ' the exception ends the table build and is logged.
-                        Dim dateTimeEdited As String = Functions.DateTime.FormatForStartPage(item.Edited_LocalTime, Me.Provider.CurrentUser.Language, False, True, False, isDaylightSavingTime, True)
+                        Dim dateTimeEdited As String = Functions.DateTime.FormatForStartPage(item.Edited_LocalTime, Me.Provider.CurrentUser.Language, False, True, False, usePrepositionWithDate, True)
                         wordDocBuilder.CellFormat.Width = MAINTABLE_COLUMN_3_LAST_EITED_WIDTH
                         wordDocBuilder.Write(dateTimeEdited)
 
