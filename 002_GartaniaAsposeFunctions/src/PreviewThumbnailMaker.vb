@@ -74,7 +74,7 @@ Public Class PreviewThumbnailMaker
     Private Shared Sub ProcessDocumentByType(webServiceServer As DocumentStoreServiceClient, provider As GartaNia.Fundamentals.Model.Provider, sourceFile As DocumentToCreateThumbnailPreview, documentType As Helper.DocumentType)
         Dim document As Object = Nothing
         Dim vFirstPicture As Bitmap
-        Dim firstPictureLeftCroppedPixels As Integer = 0
+        Dim extractedPageCount As Integer = 0
         Select Case documentType
             Case Helper.DocumentType.Word
                 Dim wdlic As New Aspose.Words.License
@@ -143,7 +143,7 @@ Public Class PreviewThumbnailMaker
                     Exit Select
             End Select
 
-            ' i is the zero-based source page. firstPictureLeftCroppedPixels counts the pages
+            ' i is the zero-based source page. extractedPageCount counts the pages
             ' that produced an image or failed and becomes the stored page number.
             Dim i As Integer = 0
             ' Templates keep the PageNumberToExtract and UsePageCountLimitation set by the
@@ -174,7 +174,7 @@ Public Class PreviewThumbnailMaker
                     ' Stops at the end of the document or once enough non-blank pages are
                     ' rendered. Skipped blank pages mean more source pages than
                     ' PageNumberToExtract may be read.
-                    While i < documentPageCount AndAlso firstPictureLeftCroppedPixels < sourceFile.PageNumberToExtract
+                    While i < documentPageCount AndAlso extractedPageCount < sourceFile.PageNumberToExtract
                         Try
                             If sourceFile.CancelImageExtraction Then
                                 Exit Sub
@@ -214,12 +214,12 @@ Public Class PreviewThumbnailMaker
                                 currentUnprocessedPage = True
                                 sourceFile.CurrentExtractedPageNumber = -1
                             Else
-                                firstPictureLeftCroppedPixels += 1
-                                sourceFile.CurrentExtractedPageNumber = firstPictureLeftCroppedPixels
+                                extractedPageCount += 1
+                                sourceFile.CurrentExtractedPageNumber = extractedPageCount
                                 ' Orientation is taken from the first non-blank page after
                                 ' cropping and applies to every later page and to the
                                 ' placeholder.
-                                If firstPictureLeftCroppedPixels = 1 Then
+                                If extractedPageCount = 1 Then
                                     If vFirstPicture.Size.Width > vFirstPicture.Size.Height Then
                                         sourceFile.IsLandscape = True
                                     Else
@@ -250,8 +250,8 @@ Public Class PreviewThumbnailMaker
                             ' with the next source page.
                             sourceFile.CurrentExtractedPageErrorMessage = ex.ToString
                             If sourceFile.CurrentExtractedPageNumber = -1 Then
-                                firstPictureLeftCroppedPixels += 1
-                                sourceFile.CurrentExtractedPageNumber = firstPictureLeftCroppedPixels
+                                extractedPageCount += 1
+                                sourceFile.CurrentExtractedPageNumber = extractedPageCount
                             End If
                         Finally
                             If vFirstPicture IsNot Nothing Then
@@ -263,7 +263,7 @@ Public Class PreviewThumbnailMaker
                                 ' With 25 pages and a limit of 20, the last page is reached
                                 ' when the 20th image is produced. With 5 pages, it is reached
                                 ' at i = 4.
-                                Dim lastPage As Boolean = i + 1 = documentPageCount OrElse firstPictureLeftCroppedPixels = sourceFile.PageNumberToExtract
+                                Dim lastPage As Boolean = i + 1 = documentPageCount OrElse extractedPageCount = sourceFile.PageNumberToExtract
                                 If lastPage Then
                                     sourceFile.NeedToContinueImageExtraction = False
                                 End If
@@ -276,7 +276,7 @@ Public Class PreviewThumbnailMaker
                             End If
                         End Try
                     End While
-                    sourceFile.CurrentExtractedPageNumber = firstPictureLeftCroppedPixels
+                    sourceFile.CurrentExtractedPageNumber = extractedPageCount
             End Select
             If sourceFile.CancelImageExtraction Then
                 Exit Sub
