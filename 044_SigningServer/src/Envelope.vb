@@ -531,17 +531,17 @@ Public Class Envelope
             If exceptionTimeSpan.TotalDays > 5 Then
                 sendEmail = False
             End If
-            Dim isAuditLogged As Boolean = True
+            Dim isTryCatched As Boolean = True
             ' Whenever this branch is taken, the timestamp moves to the current local time and the
             ' span for the next call restarts from zero.
             If sendEmail OrElse exceptionTimeSpan.TotalMinutes > 30 Then
-                isAuditLogged = False
+                isTryCatched = False
                 _exceptionLogLastTime = DateTime.Now
             End If
             ' The current stack trace is appended so the log shows which conversion path hit the
             ' problem.
             Dim exceptionData = exceptionHeader & vbCrLf & System.Environment.StackTrace
-            LogException.MultipleLog(provider, exceptionData, ExceptionType.SigningService, isAuditLogged, 2)
+            LogException.MultipleLog(provider, exceptionData, ExceptionType.SigningService, isTryCatched, 2)
         Catch
         End Try
     End Sub
