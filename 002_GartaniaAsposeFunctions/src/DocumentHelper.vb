@@ -647,7 +647,7 @@ Public Class DocumentHelper
         End If
 
         If allowedDocumentType IsNot Nothing AndAlso allowedDocumentType.Count > 0 Then
-            Return DirectCast(allowedDocumentType, Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.DocumentType)).Item(0).DocumentTypeId
+            Return allowedDocumentType.Item(0).DocumentTypeId
         End If
 
         Return -1
@@ -665,7 +665,7 @@ Public Class DocumentHelper
 
 
         If allowedDocumentType IsNot Nothing AndAlso allowedDocumentType.Count > 0 Then
-            Return DirectCast(allowedDocumentType, Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.DocumentType)).Item(0).DocumentTypeId
+            Return allowedDocumentType.Item(0).DocumentTypeId
         End If
 
         Return -1
