@@ -87,13 +87,11 @@ Public Class EmailPropertiesManager
                 If ext = ".msg" Then
                     Dim alo As New MsgLoadOptions()
                     alo.PreferredTextEncoding = System.Text.Encoding.Default
-                    Dim al As MsgLoadOptions = alo
-                    documentEmail = MailMessage.Load(str, al)
+                    documentEmail = MailMessage.Load(str, alo)
                 ElseIf ext = ".eml" Then
                     Dim alo As New EmlLoadOptions()
                     alo.PreferredTextEncoding = System.Text.Encoding.Default
-                    Dim al As EmlLoadOptions = alo
-                    documentEmail = MailMessage.Load(str, al)
+                    documentEmail = MailMessage.Load(str, alo)
                 Else
                     documentEmail = MailMessage.Load(str)
                 End If
