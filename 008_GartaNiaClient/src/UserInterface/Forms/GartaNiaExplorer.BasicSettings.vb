@@ -239,7 +239,7 @@ Partial Public Class GartaNiaExplorer
 
         ' After the other forms are closed, the application's explorer reference points at this
         ' form again.
-        My.Application.GartaNiaExplorer() = CType(Me, GartaNiaExplorer)
+        My.Application.GartaNiaExplorer() = Me
 
     End Function
 

@@ -195,7 +195,7 @@ Namespace UserInterface.Forms
         newAction.ParentType = JournalListItem.ParentType
       ElseIf JournalTree.Focused AndAlso JournalTree.SelectedNode IsNot Nothing Then
         ' The Tag must be a NodeBase or the cast throws.
-        Dim nodeToEdit = CType(CType(JournalTree.SelectedNode.Tag, Object), Fundamentals.Model.Nodes.NodeBase)
+        Dim nodeToEdit = CType(JournalTree.SelectedNode.Tag, Fundamentals.Model.Nodes.NodeBase)
 
         newAction.Id = nodeToEdit.Id
         newAction.Name = nodeToEdit.Name
