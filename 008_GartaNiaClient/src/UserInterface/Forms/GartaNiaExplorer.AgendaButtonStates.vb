@@ -170,13 +170,13 @@ Partial Public Class GartaNiaExplorer
             Case AgendaObjectType.Committee
                 ' The job must be set before CheckAgendaCommitteeButtons, which checks
                 ' availability for button.Job.
-                AgendaFunctionsDeleteButtonItem.Job = 10612006
+                AgendaFunctionsDeleteButtonItem.Job = Job.AgendaDeleteCommittee
                 CheckAgendaCommitteeButtons(AgendaFunctionsDeleteButtonItem, TryCast(selectedNode, AgendaCommitteeNode))
 
-                AgendaFunctionsPropertiesButtonItem.Job = 10612020
+                AgendaFunctionsPropertiesButtonItem.Job = Job.AgendaCommitteeProperties
                 CheckAgendaCommitteeButtons(AgendaFunctionsPropertiesButtonItem, TryCast(selectedNode, AgendaCommitteeNode))
 
-                AgendaFunctionsMoveButtonItem.Job = 10612005
+                AgendaFunctionsMoveButtonItem.Job = Job.AgendaMoveCommittee
                 CheckAgendaCommitteeButtons(AgendaFunctionsMoveButtonItem, TryCast(selectedNode, AgendaCommitteeNode))
 
             Case AgendaObjectType.Meeting
@@ -199,7 +199,7 @@ Partial Public Class GartaNiaExplorer
             Case AgendaObjectType.AgendaItem, AgendaObjectType.AgendaItemFile
                 'select first an object type then a multiple selection
 
-                AgendaFunctionsPropertiesButtonItem.Job = 10012004
+                AgendaFunctionsPropertiesButtonItem.Job = Job.AgendaItemProperties
                 ' Properties are available only for a single selected item, never for a multiple
                 ' selection.
                 AgendaFunctionsPropertiesButtonItem.Enabled = (Not AgendaExplorer.MultipleSelectionExists) AndAlso CanViewPropertiesOfAgendaItem(AgendaExplorer.SelectedAgendaItem)
@@ -207,10 +207,10 @@ Partial Public Class GartaNiaExplorer
                 ' A multiple selection uses its own delete job and is checked against all selected
                 ' items. A single selection is checked against one item.
                 If AgendaExplorer.MultipleSelectionExists Then
-                    AgendaFunctionsDeleteButtonItem.Job = 10012040
+                    AgendaFunctionsDeleteButtonItem.Job = Job.DeleteDictionaryReferenceNode
                     AgendaFunctionsDeleteButtonItem.Enabled = CanDeleteAgendaItems(AgendaExplorer.SelectedAgendaItems)
                 Else
-                    AgendaFunctionsDeleteButtonItem.Job = 10012002
+                    AgendaFunctionsDeleteButtonItem.Job = Job.DeleteDictionaryDualNode
                     AgendaFunctionsDeleteButtonItem.Enabled = CanDeleteAgendaItem(AgendaExplorer.SelectedAgendaItem)
                 End If
         End Select
