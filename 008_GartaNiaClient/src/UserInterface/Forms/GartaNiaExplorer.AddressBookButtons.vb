@@ -228,7 +228,7 @@ Namespace UserInterface.Forms
                                 Dim Company As NodeBase = TryCast(ContactTree.SelectedNode.Tag, NodeBase)
                                 'The Person Entity table id is 'AddressBookPerson'and the company is 'AddressBookOrganization'
                                 'So the Shortcut in case of attach person to company is the person TableId.
-                                Action.ShortcutParentTableId = 25
+                                Action.ShortcutParentTableId = TableId.AddressBookPerson
                                 If Company IsNot Nothing Then
                                     Action.ShortcutParentContactId = Company.Id
                                 End If
@@ -236,7 +236,7 @@ Namespace UserInterface.Forms
                                 ' The first selected contact becomes the shortcut parent that the
                                 ' other contacts are attached to.
                                 ContactItem = Contacts(0)
-                                Action.ShortcutParentTableId = 8
+                                Action.ShortcutParentTableId = TableId.AddressBookOrganization
                                 Action.ShortcutParentContactId = ContactItem.ContactId
                             End If
                             Action.ParentId = ParentId

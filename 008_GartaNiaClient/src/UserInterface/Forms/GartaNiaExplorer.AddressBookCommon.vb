@@ -280,7 +280,7 @@ Namespace UserInterface.Forms
                 ' missing.
                 If lContactItem Is Nothing OrElse ContactGroupExplorer.ContactTree.Focused Then
                     .Job = Job.Contact_AttachPerson
-                    .ShortcutParentTableId = 25
+                    .ShortcutParentTableId = TableId.AddressBookPerson
                     .ShortcutParentContactId = lContactTypeTreeId
                 Else
                     .Job = Job.Company_AttachPerson
