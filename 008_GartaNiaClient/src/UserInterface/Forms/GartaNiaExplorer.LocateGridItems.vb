@@ -325,7 +325,7 @@ Namespace UserInterface.Forms
 						' the parent file nor the document being locked.
 						If documentCanEditCurrentVersion AndAlso Not document.ReadOnlyExtension AndAlso
 				   Not document.ParentFileIsLocked AndAlso Not document.Locked Then
-							If Not document.IsLetterMergeSource OrElse document.DocumentType = 6 Then
+							If Not document.IsLetterMergeSource OrElse document.DocumentType = Fundamentals.Enums.DocumentType.UploadedLetterMergeSource Then
 								'letters only permits showing documents
 								Document_CheckOut(document, OUTree, explorer, False)
 								Exit Sub
@@ -461,7 +461,7 @@ Namespace UserInterface.Forms
 							If canEditCurrentVersion AndAlso Not document.ReadOnlyExtension AndAlso
 					 Not document.ParentFileIsLocked AndAlso
 					Not Common.MyApplication.OpenedDocuments.ContainsKey(document.Id) Then
-								If Not document.IsLetterMergeSource OrElse document.DocumentType = 6 Then
+								If Not document.IsLetterMergeSource OrElse document.DocumentType = Fundamentals.Enums.DocumentType.UploadedLetterMergeSource Then
 									'letters only permits showing documents
 									Document_AskAction(document, explorer)
 									Exit Sub
@@ -481,7 +481,7 @@ Namespace UserInterface.Forms
 							If canEditCurrentVersion AndAlso Not document.ParentFileIsLocked AndAlso
 					 Not document.ReadOnlyExtension AndAlso
 					Not Common.MyApplication.OpenedDocuments.ContainsKey(document.Id) Then
-								If Not document.IsLetterMergeSource OrElse document.DocumentType = 6 Then
+								If Not document.IsLetterMergeSource OrElse document.DocumentType = Fundamentals.Enums.DocumentType.UploadedLetterMergeSource Then
 									'letters only permits showing documents
 									Document_CheckOut(document, OUTree, explorer, False)
 									Exit Sub

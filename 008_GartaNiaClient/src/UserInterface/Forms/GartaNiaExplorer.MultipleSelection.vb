@@ -101,7 +101,7 @@ Namespace UserInterface.Forms
 
                     For Each item As OUItem In ouItemList
                         'Disallow "DELETE" operation on Journal document image.
-                        canCheckOut = canCheckOut AndAlso item.IsLetterMergeSource = False AndAlso item.IsLetterMergeSourceShortcut = False AndAlso item.IsUsedAsLetterMergeSource = False AndAlso If((item.ParentType = NodeType.Journal AndAlso item.ParentId = 48) OrElse item.ParentType = 135, False, True)
+                        canCheckOut = canCheckOut AndAlso item.IsLetterMergeSource = False AndAlso item.IsLetterMergeSourceShortcut = False AndAlso item.IsUsedAsLetterMergeSource = False AndAlso If((item.ParentType = NodeType.Journal AndAlso item.ParentId = 48) OrElse item.ParentType = NodeType.FavouriteFolder, False, True)
                         canCheckOut = canCheckOut AndAlso CheckDocumentDeletePermissions(item)
 
                         If Not canCheckOut Then 
