@@ -273,9 +273,8 @@ Partial Public Class GartaNiaExplorer
             Case Fundamentals.Enums.NodeType.WorkflowForm
                 permission = CommonFunctions.FormFolderPermission(ouItem.ParentId)
         End Select
-        Dim canViewProperties As Boolean = permission IsNot Nothing AndAlso permission.HasPermission(FunctionsEnum.UserCanViewLogChangesofItem)
 
-        Return canViewProperties
+        Return permission IsNot Nothing AndAlso permission.HasPermission(FunctionsEnum.UserCanViewLogChangesofItem)
     End Function
 
     Private Sub CheckArchiveFolderNode(ByVal node As DevComponents.AdvTree.Node, ByVal nodeBase As Global.GartaNia.Fundamentals.Model.Nodes.NodeBase)

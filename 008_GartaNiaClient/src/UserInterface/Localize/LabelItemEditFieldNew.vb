@@ -52,8 +52,7 @@ Namespace UserInterface.Localize
         End Property
         Protected Overrides ReadOnly Property TopPanelSubTitle As String
             Get
-                Dim ret As String = String.Empty
-                Return ret
+                Return String.Empty
             End Get
         End Property
         Protected Overrides ReadOnly Property TopPanelImage As System.Drawing.Bitmap

@@ -745,8 +745,7 @@ Namespace UserInterface.Forms.PerfomanceTest
             End If
             Dim webServerPathLess As String = webServerPath.Substring("http://".Length)
             Dim indexFirstSlash As Integer = webServerPathLess.IndexOf("/")
-            Dim webServerPCName As String = webServerPathLess.Substring(0, indexFirstSlash)
-            Return webServerPCName
+            Return webServerPathLess.Substring(0, indexFirstSlash)
         End Function
 
         ''' <summary>
