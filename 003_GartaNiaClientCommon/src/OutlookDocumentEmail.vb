@@ -140,7 +140,7 @@ Public Class OutlookDocumentEmail
     Public ReadOnly Property EmailType() As Drawing.Bitmap
         Get
             'avoiding converting txt attachment to document
-            Return Images.GetBitmap(If(CInt(Document.Image) = GartaNia.Fundamentals.Enums.Images.txt_attachment, CType(Enums.Images.documents, Enums.Images), Document.Image), Document.Extension, Enums.ImageResolution.ImageResolution16)
+            Return Images.GetBitmap(If(CInt(Document.Image) = GartaNia.Fundamentals.Enums.Images.txt_attachment, Enums.Images.documents, Document.Image), Document.Extension, Enums.ImageResolution.ImageResolution16)
         End Get
     End Property
     ''' <summary>
