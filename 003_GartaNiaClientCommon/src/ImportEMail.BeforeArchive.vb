@@ -28,7 +28,7 @@ Partial Public Class ImportEMail
             If Not documentEmail.Document Is Nothing Then
                 documentEmail.CurrentImportLocation = selectedNode
                 ' Evaluated once and shared by the e-mail and every attachment below.
-                Dim taggingEnabled As Boolean = (CType(CType(GartaNia.Fundamentals.Model.Settings.AllSettings(Fundamentals.Model.Setting.SettingEnum.EnableDocumentTagging).Value, DropDownValueNew).Value(TypeSetting.UserSetting), Integer) = 10017)
+                Dim taggingEnabled As Boolean = (CType(CType(GartaNia.Fundamentals.Model.Settings.AllSettings(Fundamentals.Model.Setting.SettingEnum.EnableDocumentTagging).Value, DropDownValueNew).Value(TypeSetting.UserSetting), Integer) = SettingDropDownItemNew.Yes)
                 UpdateDocumentBeforeArchive(documentEmail.Document, documentEmail.Location, selectedNode)
                 ' Properties and custom data are gathered only on the first call for an item.
                 ' Later calls refresh only the location fields, so values gathered earlier are not
@@ -396,7 +396,7 @@ Partial Public Class ImportEMail
     ''' </summary>
     Private Sub SetDocumentDirection()
         Dim documentDirection As DropDownValueNew = CType(GartaNia.Fundamentals.Model.Settings.AllSettings(Fundamentals.Model.Setting.SettingEnum.EnableDocumentDirections).Value, DropDownValueNew)
-        If CType(documentDirection.Value(TypeSetting.UserSetting), Integer) = 10018 Then
+        If CType(documentDirection.Value(TypeSetting.UserSetting), Integer) = SettingDropDownItemNew.No Then
             DocumentDirectionComboBoxEx.SelectedIndex = 0
             Return
         End If

@@ -460,7 +460,7 @@ Partial Public Class ImportEMail
             For Each currentMail As ImportOutlookMessages.Mail In _Email
                 Dim outlook As New OutlookDocumentEmail(DocList, currentMail)
                 Select Case ForceEMailAttachmentsToBeArchivedSeparately
-                    Case 10009
+                    Case SettingDropDownItemNew.Unchecked
                         outlook.IsNeedImportAttachments = False
                 End Select
 

@@ -202,7 +202,7 @@ Partial Public Class ImportEMail
                 Dim isNeedImport = Not AttachmentShouldBeExcluded(atts.GetFullFileName, OutlookExclusions) AndAlso Not atts.IsEmbedded
 
                 ' A setting value of 10009 switches import off for every attachment.
-                If isNeedImport Then isNeedImport = ForceEMailAttachmentsToBeArchivedSeparately <> 10009
+                If isNeedImport Then isNeedImport = ForceEMailAttachmentsToBeArchivedSeparately <> Setting.SettingDropDownItemNew.Unchecked
 
                 atts.IsNeedImport = isNeedImport
             Next

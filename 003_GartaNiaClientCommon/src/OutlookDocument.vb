@@ -395,7 +395,7 @@ Public MustInherit Class OutlookDocument
         If fillCustomData Then
             ' True only when the OutlookEmailAddress drop-down value is 10017; then addresses
             ' keep their parenthesised part.
-            Dim outlookEmailAddressAdd As Boolean = (CType(Settings.AllSettings(GartaNia.Fundamentals.Model.Setting.SettingEnum.OutlookEmailAddress).Value, Setting.DropDownValueNew).Value(Nothing) = 10017)
+            Dim outlookEmailAddressAdd As Boolean = (CType(Settings.AllSettings(GartaNia.Fundamentals.Model.Setting.SettingEnum.OutlookEmailAddress).Value, Setting.DropDownValueNew).Value(Nothing) = Setting.SettingDropDownItemNew.Yes)
 
             GetCustomDataAndDateTaken(email, outlookEmailAddressAdd, xmlCustomData, document.DateTaken)
         End If

@@ -14,10 +14,10 @@ Public Class ArchiveDocument
     ''' -1 marks the setting as not yet loaded. It is cached in a shared field, so it is read once
     ''' per process.
     ''' </summary>
-    Private Shared _UniqueDocumentTitlesSetting As Setting.SettingDropDownItemNew = CType(-1, Setting.SettingDropDownItemNew)
+    Private Shared _UniqueDocumentTitlesSetting As Setting.SettingDropDownItemNew = Setting.SettingDropDownItemNew.NotDefined
     Private Shared ReadOnly Property UniqueDocumentTitlesSetting() As Setting.SettingDropDownItemNew
         Get
-            If CInt(_UniqueDocumentTitlesSetting) = -1 Then
+            If CInt(_UniqueDocumentTitlesSetting) = Setting.SettingDropDownItemNew.NotDefined Then
                 _UniqueDocumentTitlesSetting = CType(Settings.AllSettings(Setting.SettingEnum.UniqueDocumentTitles).Value, Setting.DropDownValueNew).Value(Setting.TypeSetting.AdminSetting)
             End If
             Return _UniqueDocumentTitlesSetting
