@@ -647,7 +647,7 @@ Public Class DocumentInfoControl
                     CreateDraftRadioButton.Checked = False
                 ' Minus one is the value CheckinVersionSuggestion returns when no real direction
                 ' is chosen. In that case published wins over draft.
-                Case -1 'Unknown - do not select now
+                Case DocumentDirectionCheckinSuggestion.Unknown 'Unknown - do not select now
                     If CreatePublishedRadioButton.Enabled Then
                         CreatePublishedRadioButton.Checked = totalyRightToPublish
                     ElseIf CreateDraftRadioButton.Enabled Then

@@ -41,7 +41,7 @@ Partial Public Class ImportEMail
 
                 ' Direction 0 offers no lock, so the checkbox is hidden and cleared rather than
                 ' left with a stale state.
-                If DocReceipt.DocumentDirection = 0 Then
+                If DocReceipt.DocumentDirection = DocumentDirectionEnum.None Then
                     With LockCheckBox
                         .Visible = False
                         .Checked = False
