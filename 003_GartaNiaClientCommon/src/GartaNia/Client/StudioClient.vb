@@ -1,5 +1,5 @@
 ' Client classes that the workflow studio (007) and the client (008) both use, written from their
-' callers: only the members they call. SplashScreen is moved down here from 008/src/Added.
+' callers: only the members they call.
 
 Namespace Global.GartaNia.Client
     ''' <summary>
