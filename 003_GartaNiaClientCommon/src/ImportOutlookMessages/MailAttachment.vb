@@ -49,8 +49,7 @@ Namespace ImportOutlookMessages
                 If fileExtension = "" Then
                     Return fileName
                 Else
-                    Dim res As String = String.Format("{0}.{1}", fileName, fileExtension)
-                    Return res
+                    Return String.Format("{0}.{1}", fileName, fileExtension)
                 End If
             End Get
         End Property
