@@ -41,7 +41,7 @@ Partial Public Class ImportEMail
 
                 ' Direction 0 offers no lock, so the checkbox is hidden and cleared rather than
                 ' left with a stale state.
-                If DocReceipt.DocumentDirection = 0 Then
+                If DocReceipt.DocumentDirection = DocumentDirectionEnum.None Then
                     With LockCheckBox
                         .Visible = False
                         .Checked = False
@@ -460,7 +460,7 @@ Partial Public Class ImportEMail
             For Each currentMail As ImportOutlookMessages.Mail In _Email
                 Dim outlook As New OutlookDocumentEmail(DocList, currentMail)
                 Select Case ForceEMailAttachmentsToBeArchivedSeparately
-                    Case 10009
+                    Case SettingDropDownItemNew.Unchecked
                         outlook.IsNeedImportAttachments = False
                 End Select
 
