@@ -244,12 +244,12 @@ Namespace My
                     ' ExtendedInfo is refreshed only when a license with a customer name is known;
                     ' otherwise the previous value is kept and saved again below.
                     If Not Me.License Is Nothing AndAlso Not String.IsNullOrWhiteSpace(Me.License.CustomerName) Then
-                        Dim watsonSpeedWatch As Stopwatch = Stopwatch.StartNew()
+                        Dim execSpeedWatchLoadExtendedText As Stopwatch = Stopwatch.StartNew()
                         GartaNia.Client.Common.MyApplication.TrackIfSlow(String.Format("LoadExtendedText for CustomerName {0}", Me.License.CustomerName), timeLimit_ms, Sub()
                                                                                                                                                                               Me.ExtendedInfo = GartaNia.Client.Common.MyApplication.LicenseServiceClient.LoadExtendedText(Me.License.CustomerName)
                                                                                                                                                                           End Sub)
-                        watsonSpeedWatch.Stop()
-                        Track(String.Format("LoadExtendedText time={0:F1}s", watsonSpeedWatch.Elapsed.TotalSeconds))
+                        execSpeedWatchLoadExtendedText.Stop()
+                        Track(String.Format("LoadExtendedText time={0:F1}s", execSpeedWatchLoadExtendedText.Elapsed.TotalSeconds))
                     End If
                     If Not String.IsNullOrEmpty(Me.ExtendedInfo) Then
                         Track(String.Format("Me.ExtendedInfo: {0}", Me.ExtendedInfo))

@@ -144,7 +144,7 @@ Namespace UserInterface.Forms
                     Common.MyApplication.ExplorerManager.RespondToSelect = True
 
                 End If
-                Dim excludeFirstTroubleDescription As Integer = 0
+                Dim shortcutParentId As Integer = 0
 
                 If nodeType = NodeType.FileShortcut Then
                     ' For shortcuts, the parent id of the currently selected item is passed to
@@ -152,10 +152,10 @@ Namespace UserInterface.Forms
                     ' passed.
                     Dim shortcutNode As NodeBase = SelectedItemToNode()
                     If shortcutNode IsNot Nothing Then
-                        excludeFirstTroubleDescription = shortcutNode.Parent
+                        shortcutParentId = shortcutNode.Parent
                     End If
                 End If
-                OUTree.LocateNode(nodes, nodeType, id, True, excludeFirstTroubleDescription)
+                OUTree.LocateNode(nodes, nodeType, id, True, shortcutParentId)
                 ' This relies on LocateNode leaving a node selected.
                 OUTree.SelectedNode.EnsureVisible()
                 OUTree.Focus()

@@ -344,10 +344,10 @@ Namespace UserInterface.Forms
 
             If CurrentOUTreeExplorer IsNot Nothing Then
 
-                Dim canGoToModules As Boolean = IsSelectionHomogeneous(GetSelectedOUItems, False)
+                Dim typeIsHomogeneous As Boolean = IsSelectionHomogeneous(GetSelectedOUItems, False)
 
-                Dim compoundSelection As Boolean = canGoToModules
-                If ouItemList Is Nothing OrElse ouItemList.Count = 0 Then compoundSelection = False
+                Dim deleteAllowed As Boolean = typeIsHomogeneous
+                If ouItemList Is Nothing OrElse ouItemList.Count = 0 Then deleteAllowed = False
 
                 Dim notStandAloneNotes As Boolean = False
                 Dim notOuDocument As Boolean = True
@@ -377,11 +377,11 @@ Namespace UserInterface.Forms
 
                 SendNumberToClipboardButtonItem.Visible = If(notOuDocument = False,
                                                         False,
-                                                        canGoToModules)
+                                                        typeIsHomogeneous)
 
-                SetEnabledControlsWithChildren(ShareButtonItem, canGoToModules, False, True, True)
+                SetEnabledControlsWithChildren(ShareButtonItem, typeIsHomogeneous, False, True, True)
 
-                If compoundSelection Then
+                If deleteAllowed Then
                     For Each item As OUItem In ouItemList
 
                         Dim canManageDocument As Boolean = True
@@ -395,13 +395,13 @@ Namespace UserInterface.Forms
                         End If
 
                         If Not canManageDocument Then
-                            compoundSelection = False
+                            deleteAllowed = False
                             Exit For
                         End If
                     Next
                 End If
 
-                Me.DeleteButtonItem.Enabled = compoundSelection
+                Me.DeleteButtonItem.Enabled = deleteAllowed
 
                 If notStandAloneNotes OrElse ouItemList Is Nothing OrElse ouItemList.Count = 0 Then
                     Me.VersionsButtonItem.Enabled = False

@@ -359,7 +359,7 @@ Namespace UserInterface.Forms
                     ' Starts False. It is read when no file is found, to choose between a message
                     ' and returning False. It changes only if LoadFilesByNumber takes it by
                     ' reference and sets it.
-                    Dim pressEnter As New Boolean
+                    Dim isExists As New Boolean
                     Dim file As Fundamentals.Model.File = Nothing
                     If identitySearch Then
                         Dim fileList As Fundamentals.Model.GartaNiaObjectList(Of Fundamentals.Model.File) = Fundamentals.Model.File.LoadByIdentity(My.MyApplication.Provider, searchText)
@@ -482,7 +482,7 @@ Namespace UserInterface.Forms
                             End If
                         End If
                     Else
-                        file = Fundamentals.Model.File.LoadFilesByNumber(My.MyApplication.Provider, searchText, pressEnter)
+                        file = Fundamentals.Model.File.LoadFilesByNumber(My.MyApplication.Provider, searchText, isExists)
                     End If
                     If (file IsNot Nothing) Then
                         ' The permission is read before the discarded check, but a discarded file
@@ -509,10 +509,10 @@ Namespace UserInterface.Forms
                         End If
                     Else
                         runningProcess.EndIfProgressRunning()
-                        ' When pressEnter is set, a missing file is reported as a permission
+                        ' When isExists is set, a missing file is reported as a permission
                         ' message with the typed text. Otherwise the method returns False without
                         ' a message.
-                        If (pressEnter = True) Then
+                        If (isExists = True) Then
                             MsgBox(Label.GetLabel("@GartaNiaExplorer_NoPermissionToSeeFile", searchText), MsgBoxStyle.Information, Label.GetLabel("@GartaNiaExplorer_ConflictWithPermissions"))
                         Else
                             returnValue = False

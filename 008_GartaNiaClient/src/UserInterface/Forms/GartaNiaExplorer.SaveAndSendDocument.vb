@@ -284,7 +284,7 @@ Namespace UserInterface.Forms
             ' keeps its default value and a FileAction is built instead, with Id left at 0.
             If job = documentJob Then
                 'Check document internal structure 
-                Dim enrolledInSubGartaNia As Boolean = False
+                Dim hasNonDocumentItem As Boolean = False
                 If isRelatedProjectsTreeVisible Then
                     ' Any selected item that is not a document or a document shortcut, such as a
                     ' folder, aborts the whole save. The loop stops at the first one found.
@@ -293,7 +293,7 @@ Namespace UserInterface.Forms
                             Case Enums.NodeType.Document, Enums.NodeType.DocumentShortCut
                                 ' OK
                             Case Else
-                                enrolledInSubGartaNia = True
+                                hasNonDocumentItem = True
                                 Exit For
                         End Select
                     Next
@@ -302,12 +302,12 @@ Namespace UserInterface.Forms
                         Case Enums.NodeType.Document, Enums.NodeType.DocumentShortCut
                             ' OK
                         Case Else
-                            enrolledInSubGartaNia = True
+                            hasNonDocumentItem = True
                     End Select
                 End If
                 ' No action runs for a non-document item; the debug exception is raised and the
                 ' method returns.
-                If enrolledInSubGartaNia Then
+                If hasNonDocumentItem Then
                     ThrowDebugException(New Exception("Debug exception: DEV say: GartaNiaExplorer - SaveDocument - attempt load document for not document OUItem!"))
                     Exit Sub
                 End If
