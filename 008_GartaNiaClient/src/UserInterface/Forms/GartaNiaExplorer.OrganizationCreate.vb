@@ -420,11 +420,11 @@ Partial Public Class GartaNiaExplorer
 #End Region
 
     Public Sub PropertiesButtonItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles PropertiesButtonItem.Click, Media_PropertiesButton.Click
-        Dim isSourceRibbon As Boolean = False
+        Dim isSourceKeyboard As Boolean = False
         ' The flag is True only for DotNetBar source args whose source is the keyboard. Any other
         ' EventArgs give False.
-        If TypeOf e Is DevComponents.DotNetBar.Events.EventSourceArgs Then isSourceRibbon = DirectCast(e, DevComponents.DotNetBar.Events.EventSourceArgs).Source = DevComponents.DotNetBar.eEventSource.Keyboard
-        Me.PropertiesButtonPerformAction(isSourceRibbon)
+        If TypeOf e Is DevComponents.DotNetBar.Events.EventSourceArgs Then isSourceKeyboard = DirectCast(e, DevComponents.DotNetBar.Events.EventSourceArgs).Source = DevComponents.DotNetBar.eEventSource.Keyboard
+        Me.PropertiesButtonPerformAction(isSourceKeyboard)
     End Sub
 
 #End Region

@@ -47,7 +47,7 @@ Namespace UserInterface.Forms
                 ' Here we decide do we need multiple descision, or not
                 ' Multiple descision - show the form with a list of all checked documents to save
                 ' If not Daily Mail, e.g. Search Results ==> do not use Multiple Descision
-                Dim notMultipleDocumentDescision As Boolean = False
+                Dim multipleDocumentDescision As Boolean = False
 
                 ' The daily mail explorer never counts the selection, so it always keeps the
                 ' singular job it was given.
@@ -59,10 +59,10 @@ Namespace UserInterface.Forms
                     ' True means the combined count is above one, which switches to the plural job
                     ' below. For example, 2 documents and 0 shortcuts give 2 > 1; 1 document alone
                     ' stays singular.
-                    notMultipleDocumentDescision = (nSelectedDocumentsCount + nSelectedShortCutsCount) > 1
+                    multipleDocumentDescision = (nSelectedDocumentsCount + nSelectedShortCutsCount) > 1
                 End If
 
-                If notMultipleDocumentDescision = True Then
+                If multipleDocumentDescision = True Then
                     'Set multiple document job
                     Select Case documentJob
                         Case Enums.Job.Save_Document_To_Clipboard_Desc
@@ -190,7 +190,7 @@ Namespace UserInterface.Forms
                 ' Here we decide do we need multiple descision, or not
                 ' Multiple descision - show the form with a list of all checked documents to save
                 ' If not Daily Mail, e.g. Contact Explorer ==> do not use Multiple Descision
-                Dim notMultipleDocumentDescision As Boolean = False
+                Dim multipleDocumentDescision As Boolean = False
 
                 ' The clipboard job sums documents and shortcuts, counted with False. Other jobs
                 ' count each kind separately with True. So 1 document plus 1 shortcut is a plural
@@ -199,14 +199,14 @@ Namespace UserInterface.Forms
                     ' If Documents and Shortcuts total more than 1
                     Dim nSelectedDocumentsCount As Int32 = Me.CurrentHierarchyItemExplorer.SelectedDocumentsCount(False)
                     Dim nSelectedShortCutsCount As Int32 = Me.CurrentHierarchyItemExplorer.SelectedDocumentShortCutsCount(False)
-                    notMultipleDocumentDescision = (nSelectedDocumentsCount + nSelectedShortCutsCount) > 1
+                    multipleDocumentDescision = (nSelectedDocumentsCount + nSelectedShortCutsCount) > 1
                     'Else For the rest Save documents
                 Else
                     ' If Documents or Shortcuts total more than 1
-                    notMultipleDocumentDescision = Me.CurrentHierarchyItemExplorer.SelectedDocumentsCount(True) > 1 OrElse Me.CurrentHierarchyItemExplorer.SelectedDocumentShortCutsCount(True) > 1
+                    multipleDocumentDescision = Me.CurrentHierarchyItemExplorer.SelectedDocumentsCount(True) > 1 OrElse Me.CurrentHierarchyItemExplorer.SelectedDocumentShortCutsCount(True) > 1
                 End If
 
-                If notMultipleDocumentDescision = True Then
+                If multipleDocumentDescision = True Then
                     'Set multiple document job
                     Select Case documentJob
                         Case Enums.Job.Save_Document_To_Clipboard_Desc
