@@ -125,12 +125,12 @@ Namespace Global.GartaNia.Client.UI.GartaniaTreeView
         ''' <summary>
         ''' Follows path (the model nodes from the top down) through the tree, loading the levels on the
         ''' way, to the node of the object (nodeType, id); with selectNode the node reached is selected.
-        ''' At the first step a node whose id is excludeFirstTroubleDescription is passed over when
+        ''' At the first step a node whose id is excludeFirstParentId is passed over when
         ''' another one fits too. NodeIsFound tells whether the object itself was reached.
         ''' </summary>
         Public Overridable Sub LocateNode(path As Global.GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Global.GartaNia.Fundamentals.Model.Nodes.NodeBase),
                                           nodeType As Global.GartaNia.Fundamentals.Enums.NodeType, id As Integer,
-                                          Optional selectNode As Boolean = True, Optional excludeFirstTroubleDescription As Integer = 0)
+                                          Optional selectNode As Boolean = True, Optional excludeFirstParentId As Integer = 0)
             NodeIsFound = False
             If path Is Nothing OrElse path.Count = 0 Then Return
             Dim level As IEnumerable(Of DevComponents.AdvTree.Node) = Nodes.Cast(Of DevComponents.AdvTree.Node)()
@@ -141,8 +141,8 @@ Namespace Global.GartaNia.Client.UI.GartaniaTreeView
                 If matches.Count = 0 AndAlso reached Is Nothing Then
                     matches = level.SelectMany(Function(n) LoadedChildNodes(n).Cast(Of DevComponents.AdvTree.Node)()).Where(Function(n) HoldsObject(n, stepNode.NodeType, stepNode.Id)).ToList()
                 End If
-                If isFirstStep AndAlso excludeFirstTroubleDescription > 0 AndAlso matches.Count > 1 Then
-                    matches.RemoveAll(Function(n) DirectCast(n.Tag, Global.GartaNia.Fundamentals.Model.Nodes.NodeBase).Id = excludeFirstTroubleDescription)
+                If isFirstStep AndAlso excludeFirstParentId > 0 AndAlso matches.Count > 1 Then
+                    matches.RemoveAll(Function(n) DirectCast(n.Tag, Global.GartaNia.Fundamentals.Model.Nodes.NodeBase).Id = excludeFirstParentId)
                 End If
                 isFirstStep = False
                 If matches.Count = 0 Then Continue For

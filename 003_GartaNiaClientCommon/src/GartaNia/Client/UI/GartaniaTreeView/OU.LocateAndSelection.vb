@@ -144,12 +144,12 @@ Namespace Global.GartaNia.Client.UI.GartaniaTreeView
         ''' Follows path (the nodes from the top down) through the tree, loading levels as needed,
         ''' to the node of nodeType and id and selects it (unless not selectNode). NodeIsFound tells
         ''' whether it was reached; LocatePerformed follows a located node. At the first step a
-        ''' node of id excludeFirstTroubleDescription (the parent of a shortcut) is passed over
+        ''' node of id excludeFirstParentId (the parent of a shortcut) is passed over
         ''' when the step has another match.
         ''' </summary>
         Public Overrides Sub LocateNode(path As Global.GartaNia.Fundamentals.Model.GartaNiaObjectList(Of Global.GartaNia.Fundamentals.Model.Nodes.NodeBase),
                               nodeType As Global.GartaNia.Fundamentals.Enums.NodeType, id As Integer,
-                              Optional selectNode As Boolean = True, Optional excludeFirstTroubleDescription As Integer = 0)
+                              Optional selectNode As Boolean = True, Optional excludeFirstParentId As Integer = 0)
             NodeIsFound = False
             If path Is Nothing OrElse path.Count = 0 Then Return
             Dim level As DevComponents.AdvTree.NodeCollection = Nodes
@@ -161,8 +161,8 @@ Namespace Global.GartaNia.Client.UI.GartaniaTreeView
                     ' The top of the path may lie below a virtual root node: look one level down.
                     matches = level.SelectMany(Function(n) n.Nodes).Where(Function(n) IsNodeOf(n, stepNode.NodeType, stepNode.Id)).ToList()
                 End If
-                If isFirstStep AndAlso excludeFirstTroubleDescription > 0 AndAlso matches.Count > 1 Then
-                    matches.RemoveAll(Function(n) CType(n.Tag, Global.GartaNia.Fundamentals.Model.Nodes.NodeBase).Id = excludeFirstTroubleDescription)
+                If isFirstStep AndAlso excludeFirstParentId > 0 AndAlso matches.Count > 1 Then
+                    matches.RemoveAll(Function(n) CType(n.Tag, Global.GartaNia.Fundamentals.Model.Nodes.NodeBase).Id = excludeFirstParentId)
                 End If
                 isFirstStep = False
                 If matches.Count = 0 Then Continue For
