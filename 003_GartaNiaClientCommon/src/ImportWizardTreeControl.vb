@@ -831,9 +831,9 @@ Public Class ImportWizardTreeControl
                             CheckedNodes.RemoveAt(i)
                         End If
                     Next
-                    Dim list As Integer = CheckedNodes.Where(Function(o) o.Id = nodeId AndAlso o.NodeType = nodeType).Count()
+                    Dim count As Integer = CheckedNodes.Where(Function(o) o.Id = nodeId AndAlso o.NodeType = nodeType).Count()
 
-                    If list = 0 Then
+                    If count = 0 Then
                         CheckedNodes.Add(nodeModel)
                     End If
 
