@@ -36,7 +36,7 @@ Namespace Model.Providers.WebService
 			_Request.Parameters.Add("recordId", recordId.ToString)
 			_Request.Parameters.Add("logEntryId", logEntryId)
 			_Request.Parameters.Add("logEntryDataId", logEntryDataId)
-			Me.WebServiceProvider.Execute(CType(10028011, Enums.Job), _Request)
+			Me.WebServiceProvider.Execute(Enums.Job.Address_Model_Delete, _Request)
 		End Sub
 
 		Public Overrides Sub Save(ByVal address As Model.Users.Address, Optional ByVal logEntryId As Integer = 0, Optional ByRef logEntryDataId As Integer = 0)
@@ -45,7 +45,7 @@ Namespace Model.Providers.WebService
 			_Request.Parameters.Add("address", address.ToXmlString)
 			_Request.Parameters.Add("logEntryId", logEntryId)
 			_Request.Parameters.Add("logEntryDataId", logEntryDataId)
-			Me.WebServiceProvider.Execute(CType(10028010, Enums.Job), _Request)
+			Me.WebServiceProvider.Execute(Enums.Job.Address_Model_Save, _Request)
 		End Sub
 
 		Public Overrides Function LoadByParent(ByVal tableId As Enums.TableId, ByVal recordId As Integer) As GartaNiaObjectList(Of Model.Users.Address)
@@ -54,7 +54,7 @@ Namespace Model.Providers.WebService
 			_Request.Parameters.Add("TableId", tableId)
 			_Request.Parameters.Add("RecordId", recordId)
 
-			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(CType(10028009, Enums.Job), _Request)
+			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(Enums.Job.Address_Model_LoadByParent, _Request)
 
 			' A null reply gives Nothing, not an empty list, so callers must test for Nothing
 			' before iterating.
@@ -68,7 +68,7 @@ Namespace Model.Providers.WebService
 
 			_Request.Parameters.Add("AddressTypeId", addressTypeId)
 
-			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(CType(10028012, Enums.Job), _Request)
+			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(Enums.Job.Address_Model_ExistByType, _Request)
 
 			' The reply text is turned into a Boolean by Visual Basic string conversion. It must
 			' read True, False or a number, and a null reply counts as False.
@@ -82,7 +82,7 @@ Namespace Model.Providers.WebService
 			_Request.Parameters.Add("TableId", tableId)
 			_Request.Parameters.Add("RecordId", recordId)
 
-			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(CType(10028009, Enums.Job), _Request)
+			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(Enums.Job.Address_Model_LoadByParent, _Request)
 
 			If _Response.ServerReturnedNull = True Then Return Nothing
 			' The reply is read as a single address element rather than a list.

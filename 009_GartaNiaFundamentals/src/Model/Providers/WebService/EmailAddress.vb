@@ -36,7 +36,7 @@ Namespace Model.Providers.WebService
 			_Request.Parameters.Add("recordId", recordId.ToString)
 			_Request.Parameters.Add("logEntryId", logEntryId)
 			_Request.Parameters.Add("logEntryDataId", logEntryDataId)
-			Me.WebServiceProvider.Execute(CType(10029011, Enums.Job), _Request)
+			Me.WebServiceProvider.Execute(Enums.Job.EmailAddress_Model_Delete, _Request)
 		End Sub
 
 		Public Overrides Function LoadByParent(ByVal tableId As Enums.TableId, ByVal recordId As Integer, Optional ByVal loadAddressType As Boolean = False) As GartaNiaObjectList(Of Model.Users.EmailAddress)
@@ -46,7 +46,7 @@ Namespace Model.Providers.WebService
 			_Request.Parameters.Add("RecordId", recordId)
 			_Request.Parameters.Add("loadAddressType", loadAddressType)
 
-			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(CType(10029009, Enums.Job), _Request)
+			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(Enums.Job.EmailAddress_Model_LoadByParent, _Request)
 
 			' A null reply gives Nothing, not an empty list.
 			If _Response.ServerReturnedNull = True Then Return Nothing
@@ -61,7 +61,7 @@ Namespace Model.Providers.WebService
 			_Request.Parameters.Add("logEntryId", logEntryId)
 			_Request.Parameters.Add("logEntryDataId", logEntryDataId)
 
-			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(CType(10029010, Enums.Job), _Request)
+			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(Enums.Job.EmailAddress_Model_Save, _Request)
 
 			Dim _Id As Integer = 0
 			' A null reply and text that does not parse as an integer both give 0. For example,
@@ -75,7 +75,7 @@ Namespace Model.Providers.WebService
 
 			_Request.Parameters.Add("EmailAddressTypeId", emailAddressTypeId)
 
-			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(CType(10029012, Enums.Job), _Request)
+			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(Enums.Job.EmailAddress_Model_ExistByType, _Request)
 
 			' A null reply counts as False. Otherwise the text must convert to Boolean, as True,
 			' False or a number.
@@ -96,7 +96,7 @@ Namespace Model.Providers.WebService
 			If list Is Nothing Then list = New GartaNiaObjectList(Of Model.Users.EmailAddress)
 			_Request.Parameters.Add("list", list.ToXmlString)
 
-			Me.WebServiceProvider.Execute(CType(10029013, Enums.Job), _Request)
+			Me.WebServiceProvider.Execute(Enums.Job.EmailAddress_Model_SaveList, _Request)
 
 			' The cached addresses of the current user are replaced only when the list is
 			' non-empty and its first entry's RecordId equals the current UserId. An empty list
@@ -112,7 +112,7 @@ Namespace Model.Providers.WebService
 
 			_Request.Parameters.Add("functionId", CType(functionId, Integer))
 
-			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(CType(10029014, Enums.Job), _Request)
+			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(Enums.Job.EmailAddress_LoadForUsersWithModulePermission, _Request)
 
 			' A null reply gives Nothing; otherwise the reply is read as a list of strings.
 			If _Response.ServerReturnedNull = True Then Return Nothing
@@ -125,7 +125,7 @@ Namespace Model.Providers.WebService
 			_Request.Parameters.Add("TableId", tableId)
 			_Request.Parameters.Add("RecordId", recordId)
 
-			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(CType(10029009, Enums.Job), _Request)
+			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(Enums.Job.EmailAddress_Model_LoadByParent, _Request)
 
 			If _Response.ServerReturnedNull = True Then Return Nothing
 			Return Model.Users.EmailAddress.FromXml(Me.Provider, _Response.ToXmlElement)

@@ -37,7 +37,7 @@ Namespace Model.Providers.WebService
 			' The default -1 is sent to the server unchanged.
 			_Request.Parameters.Add("parentGroupId", parentGroupId)
 
-			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(CType(10006008, Enums.Job), _Request)
+			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(Enums.Job.Group_SearchLike, _Request)
 
 			' A null reply gives Nothing, not an empty list. The same holds for every
 			' list-returning load in this class.
@@ -49,7 +49,7 @@ Namespace Model.Providers.WebService
 		Public Overrides Function LoadAll() As GartaNiaObjectList(Of Model.Users.Group)
 			Dim _Request As New Provider.Request
 
-			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(CType(10006007, Enums.Job), _Request)
+			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(Enums.Job.Group_Model_LoadAll, _Request)
 
 			If _Response.ServerReturnedNull = True Then Return Nothing
 			Dim _List As New GartaNiaObjectList(Of Model.Users.Group)
@@ -61,7 +61,7 @@ Namespace Model.Providers.WebService
 
 			_Request.Parameters.Add("groupId", groupId)
 
-			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(CType(10006005, Enums.Job), _Request)
+			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(Enums.Job.Group_Model_LoadById, _Request)
 
 			If _Response.ServerReturnedNull = True Then Return Nothing
 			' The reply is read as a single group element.
@@ -71,7 +71,7 @@ Namespace Model.Providers.WebService
 		Public Overrides Function LoadAllUsersGroup() As Model.Users.Group
 			Dim _Request As New Provider.Request
 
-			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(CType(10006043, Enums.Job), _Request)
+			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(Enums.Job.Group_LoadAllUsersGroup, _Request)
 
 			If _Response.ServerReturnedNull = True Then Return Nothing
 			Return Model.Users.Group.FromXml(Me.Provider, _Response.ToXmlElement)
@@ -83,7 +83,7 @@ Namespace Model.Providers.WebService
 			' The id list is passed through as one string with no splitting or checking here.
 			_Request.Parameters.Add("groupIdList", groupIdList)
 
-			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(CType(10006025, Enums.Job), _Request)
+			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(Enums.Job.Group_Model_LoadByIdList, _Request)
 
 			If _Response.ServerReturnedNull = True Then Return Nothing
 			Dim _List As New GartaNiaObjectList(Of Model.Users.Group)
@@ -95,7 +95,7 @@ Namespace Model.Providers.WebService
 
 			_Request.Parameters.Add("groupIdList", groupIdList)
 
-			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(CType(10006027, Enums.Job), _Request)
+			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(Enums.Job.Group_Model_LoadWithChildrenByIdList, _Request)
 
 			If _Response.ServerReturnedNull = True Then Return Nothing
 			Dim _List As New GartaNiaObjectList(Of Model.Users.Group)
@@ -107,7 +107,7 @@ Namespace Model.Providers.WebService
 
 			_Request.Parameters.Add("userId", userId)
 
-			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(CType(10006006, Enums.Job), _Request)
+			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(Enums.Job.Group_Model_LoadGroupsByUserId, _Request)
 
 			If _Response.ServerReturnedNull = True Then Return Nothing
 			Dim _List As New GartaNiaObjectList(Of Model.Users.Group)
@@ -120,7 +120,7 @@ Namespace Model.Providers.WebService
 			_Request.Parameters.Add("userId", userId)
 			_Request.Parameters.Add("groupId", groupId)
 
-			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(CType(10006009, Enums.Job), _Request)
+			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(Enums.Job.Group_CheckUserIsMemberGoupOrSubGroup, _Request)
 
 			' Nothing converted to Boolean is False, so a null reply reads as not a member.
 			' Otherwise the text must convert to Boolean.
@@ -133,7 +133,7 @@ Namespace Model.Providers.WebService
 			_Request.Parameters.Add("userId", userId)
 			_Request.Parameters.Add("groupIds", groupIds)
 
-			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(CType(10006041, Enums.Job), _Request)
+			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(Enums.Job.Group_CheckUserIsGroupsMember, _Request)
 
 			' As above, a null reply reads as False.
 			If _Response.ServerReturnedNull = True Then Return Nothing Else Return _Response.ToString
@@ -149,13 +149,13 @@ Namespace Model.Providers.WebService
 
 			' The reply is converted to Integer with no null or empty check. Empty or non-numeric
 			' text throws InvalidCastException.
-			Return Me.WebServiceProvider.Execute(CType(10006011, Enums.Job), _Request).ToString
+			Return Me.WebServiceProvider.Execute(Enums.Job.Group_Save, _Request).ToString
 		End Function
 
 		Public Overrides Function SaveBelongingToGroups(group As Model.Users.Group) As Integer
 			Dim _Request As New Provider.Request
 			_Request.Parameters.Add("group", group.ToXmlString)
-			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(CType(10006037, Enums.Job), _Request)
+			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(Enums.Job.Group_SaveBelongingToGroups, _Request)
 			Dim _Result As Integer = 0
 			' Empty or unparsable text leaves the result at 0. For example, "12" returns 12 and ""
 			' returns 0.
@@ -171,7 +171,7 @@ Namespace Model.Providers.WebService
 
 			' The reply text must convert to Boolean, as True, False or a number; other text
 			' throws.
-			Return Me.WebServiceProvider.Execute(CType(10006014, Enums.Job), _Request).ToString
+			Return Me.WebServiceProvider.Execute(Enums.Job.Group_AddUser, _Request).ToString
 		End Function
 
 		Public Overrides Sub RemoveUser(ByVal groupId As Integer, ByVal userId As Integer)
@@ -180,7 +180,7 @@ Namespace Model.Providers.WebService
 			_Request.Parameters.Add("groupId", groupId)
 			_Request.Parameters.Add("userId", userId)
 
-			Me.WebServiceProvider.Execute(CType(10006015, Enums.Job), _Request)
+			Me.WebServiceProvider.Execute(Enums.Job.Group_RemoveUser, _Request)
 		End Sub
 
 		Public Overrides Sub Delete(ByVal groupId As Integer)
@@ -188,7 +188,7 @@ Namespace Model.Providers.WebService
 
 			_Request.Parameters.Add("groupId", groupId)
 
-			Me.WebServiceProvider.Execute(CType(10006012, Enums.Job), _Request)
+			Me.WebServiceProvider.Execute(Enums.Job.Group_Delete, _Request)
 		End Sub
 
 		Public Overrides Function InUse(ByVal groupId As Integer) As Enums.UseStatus
@@ -198,7 +198,7 @@ Namespace Model.Providers.WebService
 
 			' The reply text is converted to its number and then to UseStatus. A number the enum
 			' does not list passes through as an undefined value.
-			Return CType(Me.WebServiceProvider.Execute(CType(10006016, Enums.Job), _Request).ToString, Enums.UseStatus)
+			Return CType(Me.WebServiceProvider.Execute(Enums.Job.Group_InUse, _Request).ToString, Enums.UseStatus)
 		End Function
 
 		Public Overrides Function CheckName(ByVal id As Integer, ByVal name As String) As Boolean
@@ -207,7 +207,7 @@ Namespace Model.Providers.WebService
 			_Request.Parameters.Add("id", id)
 			_Request.Parameters.Add("name", name)
 
-			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(CType(10006018, Enums.Job), _Request)
+			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(Enums.Job.Group_CheckName, _Request)
 
 			' A null reply counts as False.
 			If _Response.ServerReturnedNull = True Then Return False Else Return _Response.ToString
@@ -218,7 +218,7 @@ Namespace Model.Providers.WebService
 
 			_Request.Parameters.Add("groupid", groupId)
 
-			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(CType(10006028, Enums.Job), _Request)
+			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(Enums.Job.Group_LoadAllUsersPrimaryEmails, _Request)
 
 			' A null reply gives Nothing; otherwise the reply is read as a list of strings.
 			If _Response.ServerReturnedNull = True Then Return Nothing
@@ -232,7 +232,7 @@ Namespace Model.Providers.WebService
 			_Request.Parameters.Add("parentId", parentId)
 			_Request.Parameters.Add("childId", childId)
 
-			Me.WebServiceProvider.Execute(CType(10006019, Enums.Job), _Request)
+			Me.WebServiceProvider.Execute(Enums.Job.Group_InsertRelation, _Request)
 		End Sub
 
 		Public Overrides Sub DeleteRelation(ByVal parentId As Integer, ByVal childId As Integer)
@@ -241,7 +241,7 @@ Namespace Model.Providers.WebService
 			_Request.Parameters.Add("parentId", parentId)
 			_Request.Parameters.Add("childId", childId)
 
-			Me.WebServiceProvider.Execute(CType(10006020, Enums.Job), _Request)
+			Me.WebServiceProvider.Execute(Enums.Job.Group_DeleteRelation, _Request)
 		End Sub
 
 		Public Overrides Sub RemoveADGroup(ByVal groupId As Integer)
@@ -249,13 +249,13 @@ Namespace Model.Providers.WebService
 
 			_Request.Parameters.Add("groupId", groupId)
 
-			Me.WebServiceProvider.Execute(CType(10006035, Enums.Job), _Request)
+			Me.WebServiceProvider.Execute(Enums.Job.Group_RemoveAdGroup, _Request)
 		End Sub
 
 		Public Overrides Function LoadOrganizationalUnitsForCurrentUser() As GartaNiaObjectList(Of Model.Users.Group)
 			Dim _Request As New Provider.Request
 
-			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(CType(10006038, Enums.Job), _Request)
+			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(Enums.Job.Group_LoadOrganizationalUnitsForCurrentUser, _Request)
 
 			If _Response.ServerReturnedNull = True Then Return Nothing
 			Dim _List As New GartaNiaObjectList(Of Model.Users.Group)
@@ -266,7 +266,7 @@ Namespace Model.Providers.WebService
 
 			_Request.Parameters.Add("userId", userId)
 
-			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(CType(10006039, Enums.Job), _Request)
+			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(Enums.Job.Group_LoadDepartmentGroupsByUserId, _Request)
 
 			If _Response.ServerReturnedNull = True Then Return Nothing
 			Dim _List As New GartaNiaObjectList(Of Model.Users.Group)
@@ -275,7 +275,7 @@ Namespace Model.Providers.WebService
 		Public Overrides Function LoadAllDepartmentGroups() As GartaNiaObjectList(Of Model.Users.Group)
 			Dim _Request As New Provider.Request
 
-			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(CType(10006042, Enums.Job), _Request)
+			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(Enums.Job.Group_LoadAllDepartmentGroups, _Request)
 
 			If _Response.ServerReturnedNull = True Then Return Nothing
 			Dim _List As New GartaNiaObjectList(Of Model.Users.Group)
@@ -286,7 +286,7 @@ Namespace Model.Providers.WebService
 
 			_Request.Parameters.Add("userId", userId)
 
-			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(CType(10006040, Enums.Job), _Request)
+			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(Enums.Job.Group_LoadGroupsByUserIdWithParents, _Request)
 
 			If _Response.ServerReturnedNull = True Then Return Nothing
 			Dim _List As New GartaNiaObjectList(Of Model.Users.Group)
@@ -296,7 +296,7 @@ Namespace Model.Providers.WebService
 		Public Overrides Function EntraIdLoadAll() As GartaNiaObjectList(Of Model.Users.Group)
 			Dim _Request As New Provider.Request
 
-			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(CType(10006046, Enums.Job), _Request)
+			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(Enums.Job.Group_EntraIdLoadAll, _Request)
 
 			If _Response.ServerReturnedNull = True Then Return Nothing
 			Dim _List As New GartaNiaObjectList(Of Model.Users.Group)

@@ -36,7 +36,7 @@ Namespace Model.Providers.WebService
 			_Request.Parameters.Add("recordId", recordId.ToString)
 			_Request.Parameters.Add("logEntryId", logEntryId)
 			_Request.Parameters.Add("logEntryDataId", logEntryDataId)
-			Me.WebServiceProvider.Execute(CType(10031011, Enums.Job), _Request)
+			Me.WebServiceProvider.Execute(Enums.Job.Phone_Model_Delete, _Request)
 		End Sub
 
 		Public Overrides Function Save(ByVal phone As Model.Users.Phone, Optional ByVal logEntryId As Integer = 0, Optional ByRef logEntryDataId As Integer = 0) As Integer
@@ -46,7 +46,7 @@ Namespace Model.Providers.WebService
 			_Request.Parameters.Add("logEntryId", logEntryId)
 			_Request.Parameters.Add("logEntryDataId", logEntryDataId)
 
-			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(CType(10031010, Enums.Job), _Request)
+			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(Enums.Job.Phone_Model_Save, _Request)
 
 			Dim _Id As Integer = 0
 			' A null reply and text that does not parse as an integer both give 0. For example,
@@ -61,7 +61,7 @@ Namespace Model.Providers.WebService
 			_Request.Parameters.Add("TableId", tableId)
 			_Request.Parameters.Add("RecordId", recordId)
 
-			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(CType(10031009, Enums.Job), _Request)
+			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(Enums.Job.Phone_Model_LoadByParent, _Request)
 
 			' A null reply gives Nothing, not an empty list, so callers must test for Nothing.
 			If _Response.ServerReturnedNull = True Then Return Nothing
@@ -75,7 +75,7 @@ Namespace Model.Providers.WebService
 			_Request.Parameters.Add("TableId", tableId)
 			_Request.Parameters.Add("RecordId", recordId)
 
-			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(CType(10031009, Enums.Job), _Request)
+			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(Enums.Job.Phone_Model_LoadByParent, _Request)
 
 			If _Response.ServerReturnedNull = True Then Return Nothing
 			' The reply is read as a single phone element rather than a list.
