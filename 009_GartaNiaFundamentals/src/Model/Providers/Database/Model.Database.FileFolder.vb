@@ -606,7 +606,7 @@ Namespace Model.Providers.Database
             Dim logEntry As String = GartaNia.Fundamentals.Model.PathElement.GetPathString(Me.DatabaseProvider, fileFolderId, Enums.NodeType.FileFolder, False, False)
             ' The log entry is written for the moved folder, by the current user, with
             ' logEntryData as its payload.
-            GartaNia.Fundamentals.Model.Log.LogEntry.Log(Me.DatabaseProvider, fileFolderId, CType(3, Enums.TableId), Me.DatabaseProvider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.Move, "", logEntryData, 0)
+            GartaNia.Fundamentals.Model.Log.LogEntry.Log(Me.DatabaseProvider, fileFolderId, Enums.TableId.FileFolder, Me.DatabaseProvider.UserId, GartaNia.Fundamentals.Model.Log.LogEntry.ActionType.Move, "", logEntryData, 0)
         End Sub
 
         ''' <summary>

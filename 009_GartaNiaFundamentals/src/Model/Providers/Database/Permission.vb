@@ -208,7 +208,7 @@ Namespace Model.Providers.Database
                         ' Administrative permissions are always written against table id 13 and
                         ' record id 1, whatever the permission object holds. Only group or user id
                         ' and role id come from the object.
-                        command.Parameters.Add("@TableId", SqlDbType.Int).Value = CType(13, Enums.TableId)
+                        command.Parameters.Add("@TableId", SqlDbType.Int).Value = Enums.TableId.Administration
                         command.Parameters.Add("@RecordId", SqlDbType.Int).Value = 1
                         command.Parameters.Add("@GroupId", SqlDbType.Int).Value = .GroupId
                         command.Parameters.Add("@RoleId", SqlDbType.Int).Value = .RoleId
@@ -217,7 +217,7 @@ Namespace Model.Providers.Database
                 ElseIf TypeOf permission Is AdministrativeUserPermission Then
                     command = New SqlClient.SqlCommand("Permission_User_Insert", connection)
                     With DirectCast(permission, AdministrativeUserPermission)
-                        command.Parameters.Add("@TableId", SqlDbType.Int).Value = CType(13, Enums.TableId)
+                        command.Parameters.Add("@TableId", SqlDbType.Int).Value = Enums.TableId.Administration
                         command.Parameters.Add("@RecordId", SqlDbType.Int).Value = 1
                         command.Parameters.Add("@UserId", SqlDbType.Int).Value = .UserId
                         command.Parameters.Add("@RoleId", SqlDbType.Int).Value = .RoleId
