@@ -28,7 +28,7 @@ Namespace Model.Providers.Database
         ''' caller passed it.
         ''' </summary>
         Private Overloads Sub FillProperties(ByRef ObjectData As HierarchyItem, dr As OrganizationHierachy_LoadAutomaticDiscardingArchieveItemsByParent, ByVal fillItemCount As Boolean)
-            If dr.NodeType = 3 Then
+            If dr.NodeType = NodeType.File Then
                 ObjectData = New HierachyItems.Organization.File(DatabaseProvider)
 
                 With DirectCast(ObjectData, Organization.File)
@@ -98,7 +98,7 @@ Namespace Model.Providers.Database
                     If fillItemCount = True Then .etag = String.Format("{0}{1}{2}", "ItemCount", "" & Chr(2) & "", dr.ItemCount.ToString)
 
                 End With
-            ElseIf dr.NodeType = 4 Then
+            ElseIf dr.NodeType = NodeType.FileFolder Then
                 ObjectData = New GartaNia.Fundamentals.Model.HierachyItems.Organization.FileFolder(DatabaseProvider)
 
                 With DirectCast(ObjectData, Organization.FileFolder)
@@ -159,7 +159,7 @@ Namespace Model.Providers.Database
                     If fillItemCount = True Then .etag = String.Format("{0}{1}{2}", "ItemCount", "" & Chr(2) & "", dr.ItemCount.ToString)
 
                 End With
-            ElseIf dr.NodeType = 5 Then
+            ElseIf dr.NodeType = NodeType.Document Then
                 ObjectData = New HierachyItems.Organization.Document(DatabaseProvider)
 
                 With DirectCast(ObjectData, Organization.Document)

@@ -950,7 +950,7 @@ Namespace Model.Providers.Database
                 While dr.Read
                     Dim objectNodeType As NodeType = CType(dr.NodeType, NodeType)
                     Select Case objectNodeType
-                        Case 3
+                        Case NodeType.File
                             node = New Model.Nodes.File(DatabaseProvider)
                             Dim fileNode As Model.Nodes.File = DirectCast(node, Model.Nodes.File)
                             fileNode.FileTypeId = dr.TypeId
@@ -959,7 +959,7 @@ Namespace Model.Providers.Database
                             fileNode.Title = dr.Name
                             fileNode.Number = dr.Number
                             fileNode.FileId = dr.FileId
-                        Case 4
+                        Case NodeType.FileFolder
                             node = New Model.Nodes.FileFolder(DatabaseProvider)
                             Dim fileFolderNode As Model.Nodes.FileFolder = DirectCast(node, Model.Nodes.FileFolder)
                             ' CInt on a Boolean follows Visual Basic rules, so True becomes -1 and
@@ -969,9 +969,9 @@ Namespace Model.Providers.Database
                             fileFolderNode.FileId = dr.FileId
                             fileFolderNode.FileStatusId = dr.Status
                             fileFolderNode.HasChildDocuments = dr.HasDocumentsOrDocumentShortCuts
-                        Case 1
+                        Case NodeType.OU
                             node = New Model.Nodes.OU(DatabaseProvider)
-                        Case 2
+                        Case NodeType.OUFolder
                             node = New Model.Nodes.OUFolder(DatabaseProvider)
                             DirectCast(node, Model.Nodes.OUFolder).OUID = dr.OUId
                         Case 104
@@ -979,7 +979,7 @@ Namespace Model.Providers.Database
                             Dim formFolderNode As Model.Nodes.FormFolder = DirectCast(node, Model.Nodes.FormFolder)
                             formFolderNode.FileId = dr.FileId
                             formFolderNode.FileStatusId = dr.Status
-                        Case 5
+                        Case NodeType.Document
                             node = New Model.Nodes.Document(DatabaseProvider)
                             Dim documentNode As Model.Nodes.Document = DirectCast(node, Model.Nodes.Document)
                             documentNode.Extension = dr.Extension
@@ -992,7 +992,7 @@ Namespace Model.Providers.Database
                     node.Id = dr.Id
                     ' For node type 3, Name is built by GetFileName from the title and number with
                     ' an empty third argument. Title keeps the raw name from the row.
-                    If objectNodeType = 3 Then
+                    If objectNodeType = NodeType.File Then
                         node.Name = Model.HierachyItems.Organization.OUItemNameFormatter.GetFileName(dr.Name, dr.Number, "")
                     Else
                         node.Name = dr.Name

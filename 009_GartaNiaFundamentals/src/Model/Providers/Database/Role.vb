@@ -966,7 +966,7 @@ Namespace Model.Providers.Database
         ''' not the type.
         ''' </summary>
         Private Sub GetRootObjectDataForItemSearchQuery(ByVal searchQuery As RoleForItemSearchQuery, ByRef rootObjectNodeType As NodeType, ByRef rootObjectId As Integer)
-            rootObjectNodeType = 0
+            rootObjectNodeType = NodeType.None
             rootObjectId = 0
             Select Case searchQuery.TableId
                 Case Enums.TableId.OrganizationUnit
