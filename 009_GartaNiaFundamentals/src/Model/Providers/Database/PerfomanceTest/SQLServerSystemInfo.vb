@@ -73,119 +73,119 @@ Namespace Model.Providers.Database.PerfomanceTest
 
             serverName = String.Empty
             ' Each output parameter that comes back NULL keeps the default set just above it.
-            If CType(.Parameters.Item("@ServerName").Value, Object) IsNot DBNull.Value Then
+            If .Parameters.Item("@ServerName").Value IsNot DBNull.Value Then
               serverName = System.Convert.ToString(.Parameters.Item("@ServerName").Value)
             End If
 
             Dim engineEdition As Int32
 
             engineEdition = 0
-            If CType(.Parameters.Item("@EngineEdition").Value, Object) IsNot DBNull.Value Then
+            If .Parameters.Item("@EngineEdition").Value IsNot DBNull.Value Then
               engineEdition = System.Convert.ToInt32(.Parameters.Item("@EngineEdition").Value)
             End If
 
             Dim editionId As Int64
 
             editionId = 0
-            If CType(.Parameters.Item("@EditionID").Value, Object) IsNot DBNull.Value Then
+            If .Parameters.Item("@EditionID").Value IsNot DBNull.Value Then
               editionId = System.Convert.ToInt64(.Parameters.Item("@EditionID").Value)
             End If
 
             Dim editionName As String
 
             editionName = String.Empty
-            If CType(.Parameters.Item("@Edition").Value, Object) IsNot DBNull.Value Then
+            If .Parameters.Item("@Edition").Value IsNot DBNull.Value Then
               editionName = System.Convert.ToString(.Parameters.Item("@Edition").Value)
             End If
 
             Dim isLocalDB As Boolean
 
             isLocalDB = False
-            If CType(.Parameters.Item("@IsLocalDB").Value, Object) IsNot DBNull.Value Then
+            If .Parameters.Item("@IsLocalDB").Value IsNot DBNull.Value Then
               isLocalDB = System.Convert.ToBoolean(.Parameters.Item("@IsLocalDB").Value)
             End If
 
             Dim buildClrVersionName As String
 
             buildClrVersionName = String.Empty
-            If CType(.Parameters.Item("@BuildClrVersion").Value, Object) IsNot DBNull.Value Then
+            If .Parameters.Item("@BuildClrVersion").Value IsNot DBNull.Value Then
               buildClrVersionName = System.Convert.ToString(.Parameters.Item("@BuildClrVersion").Value)
             End If
 
             Dim computerNamePhysicalNetBIOS As String
 
             computerNamePhysicalNetBIOS = String.Empty
-            If CType(.Parameters.Item("@ComputerNamePhysicalNetBIOS").Value, Object) IsNot DBNull.Value Then
+            If .Parameters.Item("@ComputerNamePhysicalNetBIOS").Value IsNot DBNull.Value Then
               computerNamePhysicalNetBIOS = System.Convert.ToString(.Parameters.Item("@ComputerNamePhysicalNetBIOS").Value)
             End If
 
             Dim instanceName As String
 
             instanceName = String.Empty
-            If CType(.Parameters.Item("@InstanceName").Value, Object) IsNot DBNull.Value Then
+            If .Parameters.Item("@InstanceName").Value IsNot DBNull.Value Then
               instanceName = System.Convert.ToString(.Parameters.Item("@InstanceName").Value)
             End If
 
             Dim machineName As String
 
             machineName = String.Empty
-            If CType(.Parameters.Item("@MachineName").Value, Object) IsNot DBNull.Value Then
+            If .Parameters.Item("@MachineName").Value IsNot DBNull.Value Then
               machineName = System.Convert.ToString(.Parameters.Item("@MachineName").Value)
             End If
 
             Dim hostName As String
 
             hostName = String.Empty
-            If CType(.Parameters.Item("@HostName").Value, Object) IsNot DBNull.Value Then
+            If .Parameters.Item("@HostName").Value IsNot DBNull.Value Then
               hostName = System.Convert.ToString(.Parameters.Item("@HostName").Value)
             End If
 
             Dim logDriveName As String
 
             logDriveName = String.Empty
-            If CType(.Parameters.Item("@LogDriveName").Value, Object) IsNot DBNull.Value Then
+            If .Parameters.Item("@LogDriveName").Value IsNot DBNull.Value Then
               logDriveName = System.Convert.ToString(.Parameters.Item("@LogDriveName").Value)
             End If
 
             Dim dataDriveName As String
 
             dataDriveName = String.Empty
-            If CType(.Parameters.Item("@DataDriveName").Value, Object) IsNot DBNull.Value Then
+            If .Parameters.Item("@DataDriveName").Value IsNot DBNull.Value Then
               dataDriveName = System.Convert.ToString(.Parameters.Item("@DataDriveName").Value)
             End If
 
             Dim logPhysicalFileName As String
 
             logPhysicalFileName = String.Empty
-            If CType(.Parameters.Item("@LogPhysicalFileName").Value, Object) IsNot DBNull.Value Then
+            If .Parameters.Item("@LogPhysicalFileName").Value IsNot DBNull.Value Then
               logPhysicalFileName = System.Convert.ToString(.Parameters.Item("@LogPhysicalFileName").Value)
             End If
 
             Dim dataPhysicalFileName As String
 
             dataPhysicalFileName = String.Empty
-            If CType(.Parameters.Item("@DataPhysicalFileName").Value, Object) IsNot DBNull.Value Then
+            If .Parameters.Item("@DataPhysicalFileName").Value IsNot DBNull.Value Then
               dataPhysicalFileName = System.Convert.ToString(.Parameters.Item("@DataPhysicalFileName").Value)
             End If
 
             Dim logFileSizeInMegabytes As Int32
 
             logFileSizeInMegabytes = 0
-            If CType(.Parameters.Item("@LogFileSizeInMegabytes").Value, Object) IsNot DBNull.Value Then
+            If .Parameters.Item("@LogFileSizeInMegabytes").Value IsNot DBNull.Value Then
               logFileSizeInMegabytes = System.Convert.ToInt32(.Parameters.Item("@LogFileSizeInMegabytes").Value)
             End If
 
             Dim dataFileSizeInMegabytes As Int32
 
             dataFileSizeInMegabytes = 0
-            If CType(.Parameters.Item("@DataFileSizeInMegabytes").Value, Object) IsNot DBNull.Value Then
+            If .Parameters.Item("@DataFileSizeInMegabytes").Value IsNot DBNull.Value Then
               dataFileSizeInMegabytes = System.Convert.ToInt32(.Parameters.Item("@DataFileSizeInMegabytes").Value)
             End If
 
             Dim logDriveFreeSpaceInMegabytes As Int32
 
             logDriveFreeSpaceInMegabytes = 0
-            If CType(.Parameters.Item("@LogDriveFreeSpaceInMegabytes").Value, Object) IsNot DBNull.Value Then
+            If .Parameters.Item("@LogDriveFreeSpaceInMegabytes").Value IsNot DBNull.Value Then
               logDriveFreeSpaceInMegabytes = System.Convert.ToInt32(.Parameters.Item("@LogDriveFreeSpaceInMegabytes").Value)
             Else
               ' A NULL free-space value becomes -1 rather than 0, so consumers can tell an unknown
@@ -197,7 +197,7 @@ Namespace Model.Providers.Database.PerfomanceTest
             Dim dataDriveFreeSpaceInMegabytes As Int32
 
             dataDriveFreeSpaceInMegabytes = 0
-            If CType(.Parameters.Item("@DataDriveFreeSpaceInMegabytes").Value, Object) IsNot DBNull.Value Then
+            If .Parameters.Item("@DataDriveFreeSpaceInMegabytes").Value IsNot DBNull.Value Then
               dataDriveFreeSpaceInMegabytes = System.Convert.ToInt32(.Parameters.Item("@DataDriveFreeSpaceInMegabytes").Value)
             Else
               dataDriveFreeSpaceInMegabytes = -1
@@ -206,21 +206,21 @@ Namespace Model.Providers.Database.PerfomanceTest
             Dim countOfDocumentVersions As Int32
 
             countOfDocumentVersions = 0
-            If CType(.Parameters.Item("@CountOfDocumentVersions").Value, Object) IsNot DBNull.Value Then
+            If .Parameters.Item("@CountOfDocumentVersions").Value IsNot DBNull.Value Then
               countOfDocumentVersions = System.Convert.ToInt32(.Parameters.Item("@CountOfDocumentVersions").Value)
             End If
 
             Dim countOfContacts As Int32
 
             countOfContacts = 0
-            If CType(.Parameters.Item("@CountOfContacts").Value, Object) IsNot DBNull.Value Then
+            If .Parameters.Item("@CountOfContacts").Value IsNot DBNull.Value Then
               countOfContacts = System.Convert.ToInt32(.Parameters.Item("@CountOfContacts").Value)
             End If
 
             Dim countOfUsers As Int32
 
             countOfUsers = 0
-            If CType(.Parameters.Item("@CountOfUsers").Value, Object) IsNot DBNull.Value Then
+            If .Parameters.Item("@CountOfUsers").Value IsNot DBNull.Value Then
               countOfUsers = System.Convert.ToInt32(.Parameters.Item("@CountOfUsers").Value)
               ' The stored count includes the guest session, so one is subtracted. The check keeps
               ' the result from going negative: 5 becomes 4, and 0 stays 0.
@@ -233,28 +233,28 @@ Namespace Model.Providers.Database.PerfomanceTest
             Dim countOfMsgDocuments As Int32
 
             countOfMsgDocuments = 0
-            If CType(.Parameters.Item("@CountOfMsgDocuments").Value, Object) IsNot DBNull.Value Then
+            If .Parameters.Item("@CountOfMsgDocuments").Value IsNot DBNull.Value Then
               countOfMsgDocuments = System.Convert.ToInt32(.Parameters.Item("@CountOfMsgDocuments").Value)
             End If
 
             Dim recoveryMode As String
 
             recoveryMode = String.Empty
-            If CType(.Parameters.Item("@RecoveryMode").Value, Object) IsNot DBNull.Value Then
+            If .Parameters.Item("@RecoveryMode").Value IsNot DBNull.Value Then
               recoveryMode = System.Convert.ToString(.Parameters.Item("@RecoveryMode").Value)
             End If
 
             Dim sizeAllDocuments As Int64
 
             sizeAllDocuments = 0
-            If CType(.Parameters.Item("@SizeAllDocuments").Value, Object) IsNot DBNull.Value Then
+            If .Parameters.Item("@SizeAllDocuments").Value IsNot DBNull.Value Then
               sizeAllDocuments = System.Convert.ToInt64(.Parameters.Item("@SizeAllDocuments").Value)
             End If
 
             Dim sizeAllDocumentsDate As Date
 
             sizeAllDocumentsDate = GartaNia.Fundamentals.General.MIN_DATE
-            If CType(.Parameters.Item("@SizeAllDocumentsDate").Value, Object) IsNot DBNull.Value Then
+            If .Parameters.Item("@SizeAllDocumentsDate").Value IsNot DBNull.Value Then
               ' A date that IsDateNearExtremDate flags is treated like NULL and leaves the value
               ' at MIN_DATE.
               If Not GartaNia.Fundamentals.General.IsDateNearExtremDate(System.Convert.ToDateTime(.Parameters.Item("@SizeAllDocumentsDate").Value)) Then
@@ -263,34 +263,34 @@ Namespace Model.Providers.Database.PerfomanceTest
             End If
             ' If the procedure returns NULL, sizeAllDocumentsConfig keeps the Int32 default of 0
             ' from its declaration.
-            If CType(.Parameters.Item("@SizeAllDocumentsConfig").Value, Object) IsNot DBNull.Value Then
+            If .Parameters.Item("@SizeAllDocumentsConfig").Value IsNot DBNull.Value Then
               sizeAllDocumentsConfig = System.Convert.ToInt32(.Parameters.Item("@SizeAllDocumentsConfig").Value)
             End If
             Dim Collation As String
 
             Collation = String.Empty
-            If CType(.Parameters.Item("@Collation").Value, Object) IsNot DBNull.Value Then
+            If .Parameters.Item("@Collation").Value IsNot DBNull.Value Then
               Collation = System.Convert.ToString(.Parameters.Item("@Collation").Value)
             End If
 
             Dim sqlServerBuildVersion As String
 
             sqlServerBuildVersion = String.Empty
-            If CType(.Parameters.Item("@SQLServerBuildVersion").Value, Object) IsNot DBNull.Value Then
+            If .Parameters.Item("@SQLServerBuildVersion").Value IsNot DBNull.Value Then
               sqlServerBuildVersion = System.Convert.ToString(.Parameters.Item("@SQLServerBuildVersion").Value)
             End If
 
             Dim serverVersionFullInfo As String
 
             serverVersionFullInfo = String.Empty
-            If CType(.Parameters.Item("@ServerVersionFullInfo").Value, Object) IsNot DBNull.Value Then
+            If .Parameters.Item("@ServerVersionFullInfo").Value IsNot DBNull.Value Then
               serverVersionFullInfo = System.Convert.ToString(.Parameters.Item("@ServerVersionFullInfo").Value)
             End If
 
             Dim GartaNiaWebServerURL As String
 
             GartaNiaWebServerURL = String.Empty
-            If CType(.Parameters.Item("@GartaNiaWebServerURL").Value, Object) IsNot DBNull.Value Then
+            If .Parameters.Item("@GartaNiaWebServerURL").Value IsNot DBNull.Value Then
               GartaNiaWebServerURL = System.Convert.ToString(.Parameters.Item("@GartaNiaWebServerURL").Value)
             End If
 
@@ -425,11 +425,11 @@ Namespace Model.Providers.Database.PerfomanceTest
 
           SQLCommand.ExecuteNonQuery()
 
-          If CType(SQLCommand.Parameters.Item("@SizeAllDocuments").Value, Object) IsNot DBNull.Value Then
+          If SQLCommand.Parameters.Item("@SizeAllDocuments").Value IsNot DBNull.Value Then
             sizeAllDocuments = System.Convert.ToInt64(SQLCommand.Parameters.Item("@SizeAllDocuments").Value)
           End If
 
-          If CType(SQLCommand.Parameters.Item("@SizeAllDocumentsDate").Value, Object) IsNot DBNull.Value Then
+          If SQLCommand.Parameters.Item("@SizeAllDocumentsDate").Value IsNot DBNull.Value Then
             sizeAllDocumentsDate = System.Convert.ToDateTime(SQLCommand.Parameters.Item("@SizeAllDocumentsDate").Value)
           End If
 
