@@ -43,9 +43,7 @@ Namespace Model.Providers.WebService
         Return Nothing
       Else
 
-        Dim rfe As Model.FileType = typeList.Where(Function(t) t.FileTypeId = fileTypeId).First()
-
-        Return rfe
+        Return typeList.Where(Function(t) t.FileTypeId = fileTypeId).First()
 
       End If
 
