@@ -26,7 +26,7 @@ Namespace Model.Providers.Database
                                   showShortCuts As Boolean, _
                                   showDocuments As Boolean) As GartaNiaObjectList(Of Model.Nodes.NodeBase)
       
-      Dim lvec As New GartaNiaObjectList(Of Model.Nodes.NodeBase)
+      Dim nodeList As New GartaNiaObjectList(Of Model.Nodes.NodeBase)
       Using cn As New SqlConnection(DatabaseProvider.ConnectionStringWithDecupleTimeOut)
         Dim DR As GetLevelOU = Nothing
 
@@ -272,26 +272,26 @@ Namespace Model.Providers.Database
             If type <> NodeType.Document Then node.HasChildren = DR.HasChildNodes OrElse (showDocuments And DR.HasDocumentsOrDocumentShortCuts)  Else node.HasChildren = False
             node.Description = DR.Description
             node.TreeNodeFontString = DR.TreeNodeFont
-            lvec.Add(node)
+            nodeList.Add(node)
           Loop
 
           ' The column view is updated only after every row has been read, so it sees the complete
           ' level.
-          Global.GartaNia.Fundamentals.Functions.NodeBase.UpdateColumnViewProperty(lvec, Me.DatabaseProvider)
+          Global.GartaNia.Fundamentals.Functions.NodeBase.UpdateColumnViewProperty(nodeList, Me.DatabaseProvider)
 
           
           Dim sortingType As SettingDropDownItemNew = DirectCast(GartaNia.Fundamentals.Model.Setting.Setting.LoadBySettingId(Me.DatabaseProvider, SettingEnum.EmailClientSortingID), DropDownValueNew)(TypeSetting.UserSetting)
-	        lvec.SortingType = sortingType
+	        nodeList.SortingType = sortingType
           ' Sorting happens after the loop, so the list comes back in SortValue order, not in the
           ' order the procedure returned the rows.
-          lvec.Sort("SortValue", sortingOrder_)
+          nodeList.Sort("SortValue", sortingOrder_)
         Finally
           ' Closing the reader also closes cn through CloseConnection. Using then disposes cn,
           ' even when Read, the node mapping or the sort throws.
           If Not DR Is Nothing Then DR.Close()
         End Try
       End Using
-      Return lvec
+      Return nodeList
     End Function
     ''' <summary>
     ''' The caller must close the returned reader, which also closes its connection. The node type

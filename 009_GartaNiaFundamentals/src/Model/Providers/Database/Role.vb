@@ -36,26 +36,26 @@ Namespace Model.Providers.Database
         ''' </summary>
         Public Overrides Function LoadByRoleId(ByVal roleId As Integer, _
                 Optional ByVal loadFunctions As Boolean = False) As GartaNia.Fundamentals.Model.Permission.Role
-            Dim qspvdr As RoleLoadById = Nothing
+            Dim dr As RoleLoadById = Nothing
 
             Try
-                qspvdr = New RoleLoadById(RoleLoadById_DR(roleId))
-                If qspvdr.Read() Then
+                dr = New RoleLoadById(RoleLoadById_DR(roleId))
+                If dr.Read() Then
                     Dim newRole As GartaNia.Fundamentals.Model.Permission.Role = Nothing
 
                     ' RoleType on the wrapper is an Integer, and it is compared against the enum
                     ' values. Any type not listed falls through with newRole left as Nothing.
-                    If qspvdr.RoleType = RoleType.Organizational Then
+                    If dr.RoleType = RoleType.Organizational Then
                         newRole = New OrganizationalRole(Me.Provider)
-                    ElseIf qspvdr.RoleType = RoleType.Administrative Then
+                    ElseIf dr.RoleType = RoleType.Administrative Then
                         newRole = New AdministrativeRole(Me.Provider)
-                    ElseIf qspvdr.RoleType = RoleType.AB Then
+                    ElseIf dr.RoleType = RoleType.AB Then
                         newRole = New ABRole(Me.Provider)
-                    ElseIf qspvdr.RoleType = RoleType.Template Then
+                    ElseIf dr.RoleType = RoleType.Template Then
                         newRole = New TemplateRole(Me.Provider)
-                    ElseIf qspvdr.RoleType = RoleType.Agenda Then
+                    ElseIf dr.RoleType = RoleType.Agenda Then
                         newRole = New AgendaRole(Me.Provider)
-                    ElseIf qspvdr.RoleType = RoleType.MetaformField Then
+                    ElseIf dr.RoleType = RoleType.MetaformField Then
                         newRole = New MetaformFieldRole(Me.Provider)
                     End If
 
@@ -63,7 +63,7 @@ Namespace Model.Providers.Database
                         ' Role_SelectById returns no Id column, so the id comes from the argument
                         ' and is set before FillProperties, which does not touch RoleId.
                         newRole.RoleId = roleId
-                        FillProperties(newRole, qspvdr)
+                        FillProperties(newRole, dr)
                         ' This makes a second round trip on a separate connection while this
                         ' reader is still open.
                         If loadFunctions AndAlso roleId > 0 Then newRole.Functions = LoadFunctionsInRole(newRole.RoleId, newRole.RoleType)
@@ -76,7 +76,7 @@ Namespace Model.Providers.Database
                 ' Closing the wrapper ends the reader, and through CommandBehavior.CloseConnection
                 ' also the connection opened in RoleLoadById_DR. This runs even on the early
                 ' Return inside the Try.
-                If qspvdr IsNot Nothing Then qspvdr.Close()
+                If dr IsNot Nothing Then dr.Close()
             End Try
             Return Nothing
         End Function
@@ -195,19 +195,19 @@ Namespace Model.Providers.Database
         ''' </summary>
         Public Overrides Function LoadAllOrganizationalRoles() As GartaNiaObjectList(Of OrganizationalRole)
             Dim Records As New GartaNiaObjectList(Of OrganizationalRole)
-            Dim qspvdr As RolesLoadByType = Nothing
+            Dim dr As RolesLoadByType = Nothing
 
             Try
-                ' The reader is assigned inside Try, so if opening fails qspvdr stays Nothing and
+                ' The reader is assigned inside Try, so if opening fails dr stays Nothing and
                 ' Finally skips Close.
-                qspvdr = New RolesLoadByType(RolesLoadByType_DR(RoleType.Organizational))
-                While qspvdr.Read
+                dr = New RolesLoadByType(RolesLoadByType_DR(RoleType.Organizational))
+                While dr.Read
                     Dim objectData As New OrganizationalRole(DatabaseProvider)
-                    FillProperties(objectData, qspvdr)
+                    FillProperties(objectData, dr)
                     Records.Add(objectData)
                 End While
             Finally
-                If qspvdr IsNot Nothing Then qspvdr.Close()
+                If dr IsNot Nothing Then dr.Close()
             End Try
 
             Return Records
@@ -229,17 +229,17 @@ Namespace Model.Providers.Database
         ''' </summary>
         Public Overrides Function LoadAllAllowedOrganizationalRoles() As GartaNiaObjectList(Of OrganizationalRole)
             Dim Records As New GartaNiaObjectList(Of OrganizationalRole)
-            Dim qspvdr As OrganizationalRolesLoadAllAllowed = Nothing
+            Dim dr As OrganizationalRolesLoadAllAllowed = Nothing
 
             Try
-                qspvdr = New OrganizationalRolesLoadAllAllowed(OrganizationalRolesLoadAllAllowed_DR)
-                While qspvdr.Read
+                dr = New OrganizationalRolesLoadAllAllowed(OrganizationalRolesLoadAllAllowed_DR)
+                While dr.Read
                     Dim objectData As New OrganizationalRole(DatabaseProvider)
-                    FillProperties(objectData, qspvdr)
+                    FillProperties(objectData, dr)
                     Records.Add(objectData)
                 End While
             Finally
-                If qspvdr IsNot Nothing Then qspvdr.Close()
+                If dr IsNot Nothing Then dr.Close()
             End Try
 
             Return Records
@@ -326,17 +326,17 @@ Namespace Model.Providers.Database
 
         Public Overrides Function LoadAllCustomSendToRoles() As GartaNiaObjectList(Of CustomSendToRole)
             Dim Records As New GartaNiaObjectList(Of CustomSendToRole)
-            Dim qspvdr As RolesLoadByType = Nothing
+            Dim dr As RolesLoadByType = Nothing
 
             Try
-                qspvdr = New RolesLoadByType(RolesLoadByType_DR(RoleType.CustomSendTo))
-                While qspvdr.Read
+                dr = New RolesLoadByType(RolesLoadByType_DR(RoleType.CustomSendTo))
+                While dr.Read
                     Dim objectData As New CustomSendToRole(DatabaseProvider)
-                    FillProperties(objectData, qspvdr)
+                    FillProperties(objectData, dr)
                     Records.Add(objectData)
                 End While
             Finally
-                If qspvdr IsNot Nothing Then qspvdr.Close()
+                If dr IsNot Nothing Then dr.Close()
             End Try
 
             Return Records
@@ -344,17 +344,17 @@ Namespace Model.Providers.Database
 
         Public Overrides Function LoadAllProjectTypeRoles() As GartaNiaObjectList(Of ProjectTypeRole)
             Dim Records As New GartaNiaObjectList(Of ProjectTypeRole)
-            Dim qspvdr As RolesLoadByType = Nothing
+            Dim dr As RolesLoadByType = Nothing
 
             Try
-                qspvdr = New RolesLoadByType(RolesLoadByType_DR(RoleType.ProjectType))
-                While qspvdr.Read
+                dr = New RolesLoadByType(RolesLoadByType_DR(RoleType.ProjectType))
+                While dr.Read
                     Dim objectData As New ProjectTypeRole(DatabaseProvider)
-                    FillProperties(objectData, qspvdr)
+                    FillProperties(objectData, dr)
                     Records.Add(objectData)
                 End While
             Finally
-                If qspvdr IsNot Nothing Then qspvdr.Close()
+                If dr IsNot Nothing Then dr.Close()
             End Try
 
             Return Records
@@ -362,17 +362,17 @@ Namespace Model.Providers.Database
 
         Public Overrides Function LoadAllDocumentTypeRoles() As GartaNiaObjectList(Of DocumentTypeRole)
             Dim Records As New GartaNiaObjectList(Of DocumentTypeRole)
-            Dim qspvdr As RolesLoadByType = Nothing
+            Dim dr As RolesLoadByType = Nothing
 
             Try
-                qspvdr = New RolesLoadByType(RolesLoadByType_DR(RoleType.DocumentType))
-                While qspvdr.Read
+                dr = New RolesLoadByType(RolesLoadByType_DR(RoleType.DocumentType))
+                While dr.Read
                     Dim objectData As New DocumentTypeRole(DatabaseProvider)
-                    FillProperties(objectData, qspvdr)
+                    FillProperties(objectData, dr)
                     Records.Add(objectData)
                 End While
             Finally
-                If qspvdr IsNot Nothing Then qspvdr.Close()
+                If dr IsNot Nothing Then dr.Close()
             End Try
 
             Return Records
@@ -380,17 +380,17 @@ Namespace Model.Providers.Database
 
         Public Overrides Function LoadAllDocumentFlowTypeRoles() As GartaNiaObjectList(Of DocumentFlowTypeRole)
             Dim Records As New GartaNiaObjectList(Of DocumentFlowTypeRole)
-            Dim qspvdr As RolesLoadByType = Nothing
+            Dim dr As RolesLoadByType = Nothing
 
             Try
-                qspvdr = New RolesLoadByType(RolesLoadByType_DR(RoleType.DocumentFlowType))
-                While qspvdr.Read
+                dr = New RolesLoadByType(RolesLoadByType_DR(RoleType.DocumentFlowType))
+                While dr.Read
                     Dim objectData As New DocumentFlowTypeRole(DatabaseProvider)
-                    FillProperties(objectData, qspvdr)
+                    FillProperties(objectData, dr)
                     Records.Add(objectData)
                 End While
             Finally
-                If qspvdr IsNot Nothing Then qspvdr.Close()
+                If dr IsNot Nothing Then dr.Close()
             End Try
 
             Return Records
@@ -398,17 +398,17 @@ Namespace Model.Providers.Database
 
         Public Overrides Function LoadAllMailListNotificationAtArrivalRoles() As GartaNiaObjectList(Of MailListNotificationAtArrivalRole)
             Dim Records As New GartaNiaObjectList(Of MailListNotificationAtArrivalRole)
-            Dim qspvdr As RolesLoadByType = Nothing
+            Dim dr As RolesLoadByType = Nothing
 
             Try
-                qspvdr = New RolesLoadByType(RolesLoadByType_DR(RoleType.MailListNotificationAtArrival))
-                While qspvdr.Read
+                dr = New RolesLoadByType(RolesLoadByType_DR(RoleType.MailListNotificationAtArrival))
+                While dr.Read
                     Dim objectData As New MailListNotificationAtArrivalRole(DatabaseProvider)
-                    FillProperties(objectData, qspvdr)
+                    FillProperties(objectData, dr)
                     Records.Add(objectData)
                 End While
             Finally
-                If qspvdr IsNot Nothing Then qspvdr.Close()
+                If dr IsNot Nothing Then dr.Close()
             End Try
 
             Return Records
@@ -416,17 +416,17 @@ Namespace Model.Providers.Database
 
         Public Overrides Function LoadAllSavedSearchRoles() As GartaNiaObjectList(Of SavedSearchRole)
             Dim Records As New GartaNiaObjectList(Of SavedSearchRole)
-            Dim qspvdr As RolesLoadByType = Nothing
+            Dim dr As RolesLoadByType = Nothing
 
             Try
-                qspvdr = New RolesLoadByType(RolesLoadByType_DR(RoleType.SavedSearch))
-                While qspvdr.Read
+                dr = New RolesLoadByType(RolesLoadByType_DR(RoleType.SavedSearch))
+                While dr.Read
                     Dim objectData As New SavedSearchRole(DatabaseProvider)
-                    FillProperties(objectData, qspvdr)
+                    FillProperties(objectData, dr)
                     Records.Add(objectData)
                 End While
             Finally
-                If qspvdr IsNot Nothing Then qspvdr.Close()
+                If dr IsNot Nothing Then dr.Close()
             End Try
 
             Return Records
@@ -434,17 +434,17 @@ Namespace Model.Providers.Database
 
         Public Overrides Function LoadAllSearchResultViewRoles() As GartaNiaObjectList(Of SearchResultViewRole)
             Dim Records As New GartaNiaObjectList(Of SearchResultViewRole)
-            Dim qspvdr As RolesLoadByType = Nothing
+            Dim dr As RolesLoadByType = Nothing
 
             Try
-                qspvdr = New RolesLoadByType(RolesLoadByType_DR(RoleType.SearchResultView))
-                While qspvdr.Read
+                dr = New RolesLoadByType(RolesLoadByType_DR(RoleType.SearchResultView))
+                While dr.Read
                     Dim objectData As New SearchResultViewRole(DatabaseProvider)
-                    FillProperties(objectData, qspvdr)
+                    FillProperties(objectData, dr)
                     Records.Add(objectData)
                 End While
             Finally
-                If qspvdr IsNot Nothing Then qspvdr.Close()
+                If dr IsNot Nothing Then dr.Close()
             End Try
 
             Return Records
@@ -452,17 +452,17 @@ Namespace Model.Providers.Database
 
         Public Overrides Function LoadAllWorkflowRoles() As GartaNiaObjectList(Of WorkflowRole)
             Dim Records As New GartaNiaObjectList(Of WorkflowRole)
-            Dim qspvdr As RolesLoadByType = Nothing
+            Dim dr As RolesLoadByType = Nothing
 
             Try
-                qspvdr = New RolesLoadByType(RolesLoadByType_DR(RoleType.Workflow))
-                While qspvdr.Read
+                dr = New RolesLoadByType(RolesLoadByType_DR(RoleType.Workflow))
+                While dr.Read
                     Dim objectData As New WorkflowRole(DatabaseProvider)
-                    FillProperties(objectData, qspvdr)
+                    FillProperties(objectData, dr)
                     Records.Add(objectData)
                 End While
             Finally
-                If qspvdr IsNot Nothing Then qspvdr.Close()
+                If dr IsNot Nothing Then dr.Close()
             End Try
 
             Return Records
@@ -470,17 +470,17 @@ Namespace Model.Providers.Database
 
         Public Overrides Function LoadAllFavouriteTabRoles() As GartaNiaObjectList(Of FavouriteTabRole)
             Dim Records As New GartaNiaObjectList(Of FavouriteTabRole)
-            Dim qspvdr As RolesLoadByType = Nothing
+            Dim dr As RolesLoadByType = Nothing
 
             Try
-                qspvdr = New RolesLoadByType(RolesLoadByType_DR(RoleType.FavouriteTab))
-                While qspvdr.Read
+                dr = New RolesLoadByType(RolesLoadByType_DR(RoleType.FavouriteTab))
+                While dr.Read
                     Dim objectData As New FavouriteTabRole(DatabaseProvider)
-                    FillProperties(objectData, qspvdr)
+                    FillProperties(objectData, dr)
                     Records.Add(objectData)
                 End While
             Finally
-                If qspvdr IsNot Nothing Then qspvdr.Close()
+                If dr IsNot Nothing Then dr.Close()
             End Try
 
             Return Records
@@ -488,17 +488,17 @@ Namespace Model.Providers.Database
 
         Public Overrides Function LoadAllFavouriteTabViewRoles() As GartaNiaObjectList(Of FavouriteTabViewRole)
             Dim Records As New GartaNiaObjectList(Of FavouriteTabViewRole)
-            Dim qspvdr As RolesLoadByType = Nothing
+            Dim dr As RolesLoadByType = Nothing
 
             Try
-                qspvdr = New RolesLoadByType(RolesLoadByType_DR(RoleType.FavouriteTabView))
-                While qspvdr.Read
+                dr = New RolesLoadByType(RolesLoadByType_DR(RoleType.FavouriteTabView))
+                While dr.Read
                     Dim objectData As New FavouriteTabViewRole(DatabaseProvider)
-                    FillProperties(objectData, qspvdr)
+                    FillProperties(objectData, dr)
                     Records.Add(objectData)
                 End While
             Finally
-                If qspvdr IsNot Nothing Then qspvdr.Close()
+                If dr IsNot Nothing Then dr.Close()
             End Try
 
             Return Records
@@ -506,17 +506,17 @@ Namespace Model.Providers.Database
 
         Public Overrides Function LoadAllReportRoles() As GartaNiaObjectList(Of ReportRole)
             Dim Records As New GartaNiaObjectList(Of ReportRole)
-            Dim qspvdr As RolesLoadByType = Nothing
+            Dim dr As RolesLoadByType = Nothing
 
             Try
-                qspvdr = New RolesLoadByType(RolesLoadByType_DR(RoleType.Report))
-                While qspvdr.Read
+                dr = New RolesLoadByType(RolesLoadByType_DR(RoleType.Report))
+                While dr.Read
                     Dim objectData As New ReportRole(DatabaseProvider)
-                    FillProperties(objectData, qspvdr)
+                    FillProperties(objectData, dr)
                     Records.Add(objectData)
                 End While
             Finally
-                If qspvdr IsNot Nothing Then qspvdr.Close()
+                If dr IsNot Nothing Then dr.Close()
             End Try
 
             Return Records
@@ -524,17 +524,17 @@ Namespace Model.Providers.Database
 
         Public Overrides Function LoadAllExternalPublishSiteRoles() As GartaNiaObjectList(Of ExternalPublishSiteRole)
             Dim Records As New GartaNiaObjectList(Of ExternalPublishSiteRole)
-            Dim qspvdr As RolesLoadByType = Nothing
+            Dim dr As RolesLoadByType = Nothing
 
             Try
-                qspvdr = New RolesLoadByType(RolesLoadByType_DR(RoleType.ExternalPublishSite))
-                While qspvdr.Read
+                dr = New RolesLoadByType(RolesLoadByType_DR(RoleType.ExternalPublishSite))
+                While dr.Read
                     Dim objectData As New ExternalPublishSiteRole(DatabaseProvider)
-                    FillProperties(objectData, qspvdr)
+                    FillProperties(objectData, dr)
                     Records.Add(objectData)
                 End While
             Finally
-                If qspvdr IsNot Nothing Then qspvdr.Close()
+                If dr IsNot Nothing Then dr.Close()
             End Try
 
             Return Records
@@ -542,17 +542,17 @@ Namespace Model.Providers.Database
 
         Public Overrides Function LoadAllNoteProfileRoles() As GartaNiaObjectList(Of NoteProfileRole)
             Dim Records As New GartaNiaObjectList(Of NoteProfileRole)
-            Dim qspvdr As RolesLoadByType = Nothing
+            Dim dr As RolesLoadByType = Nothing
 
             Try
-                qspvdr = New RolesLoadByType(RolesLoadByType_DR(RoleType.NoteProfile))
-                While qspvdr.Read
+                dr = New RolesLoadByType(RolesLoadByType_DR(RoleType.NoteProfile))
+                While dr.Read
                     Dim objectData As New NoteProfileRole(DatabaseProvider)
-                    FillProperties(objectData, qspvdr)
+                    FillProperties(objectData, dr)
                     Records.Add(objectData)
                 End While
             Finally
-                If qspvdr IsNot Nothing Then qspvdr.Close()
+                If dr IsNot Nothing Then dr.Close()
             End Try
 
             Return Records
@@ -560,17 +560,17 @@ Namespace Model.Providers.Database
 
         Public Overrides Function LoadAllAdministrativeRoles() As GartaNiaObjectList(Of AdministrativeRole)
             Dim Records As New GartaNiaObjectList(Of AdministrativeRole)
-            Dim qspvdr As RolesLoadByType = Nothing
+            Dim dr As RolesLoadByType = Nothing
 
             Try
-                qspvdr = New RolesLoadByType(RolesLoadByType_DR(RoleType.Administrative))
-                While qspvdr.Read
+                dr = New RolesLoadByType(RolesLoadByType_DR(RoleType.Administrative))
+                While dr.Read
                     Dim objectData As New AdministrativeRole(DatabaseProvider)
-                    FillProperties(objectData, qspvdr)
+                    FillProperties(objectData, dr)
                     Records.Add(objectData)
                 End While
             Finally
-                If qspvdr IsNot Nothing Then qspvdr.Close()
+                If dr IsNot Nothing Then dr.Close()
             End Try
 
             Return Records
@@ -578,17 +578,17 @@ Namespace Model.Providers.Database
 
         Public Overrides Function LoadAllTemplateRoles() As GartaNiaObjectList(Of TemplateRole)
             Dim Records As New GartaNiaObjectList(Of TemplateRole)
-            Dim qspvdr As RolesLoadByType = Nothing
+            Dim dr As RolesLoadByType = Nothing
 
             Try
-                qspvdr = New RolesLoadByType(RolesLoadByType_DR(RoleType.Template))
-                While qspvdr.Read
+                dr = New RolesLoadByType(RolesLoadByType_DR(RoleType.Template))
+                While dr.Read
                     Dim objectData As New TemplateRole(DatabaseProvider)
-                    FillProperties(objectData, qspvdr)
+                    FillProperties(objectData, dr)
                     Records.Add(objectData)
                 End While
             Finally
-                If qspvdr IsNot Nothing Then qspvdr.Close()
+                If dr IsNot Nothing Then dr.Close()
             End Try
 
             Return Records
@@ -596,17 +596,17 @@ Namespace Model.Providers.Database
 
         Public Overrides Function LoadAllAutomaticFileCreationRoles() As GartaNiaObjectList(Of AutomaticFileCreationRole)
             Dim Records As New GartaNiaObjectList(Of AutomaticFileCreationRole)
-            Dim qspvdr As RolesLoadByType = Nothing
+            Dim dr As RolesLoadByType = Nothing
 
             Try
-                qspvdr = New RolesLoadByType(RolesLoadByType_DR(RoleType.AutomaticFileCreation))
-                While qspvdr.Read
+                dr = New RolesLoadByType(RolesLoadByType_DR(RoleType.AutomaticFileCreation))
+                While dr.Read
                     Dim objectData As New AutomaticFileCreationRole(DatabaseProvider)
-                    FillProperties(objectData, qspvdr)
+                    FillProperties(objectData, dr)
                     Records.Add(objectData)
                 End While
             Finally
-                If qspvdr IsNot Nothing Then qspvdr.Close()
+                If dr IsNot Nothing Then dr.Close()
             End Try
 
             Return Records
@@ -621,22 +621,22 @@ Namespace Model.Providers.Database
         Public Overrides Function LoadFunctionsInRole(ByVal roleId As Integer, _
                 ByVal type As RoleType) As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Permission.Function)
             Dim Records As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Permission.Function)
-            Dim qspvdr As SelectByRoleId = Nothing
+            Dim dr As SelectByRoleId = Nothing
 
             Try
-                qspvdr = New SelectByRoleId(SelectByRoleId_DR(roleId))
-                While qspvdr.Read
+                dr = New SelectByRoleId(SelectByRoleId_DR(roleId))
+                While dr.Read
                     ' Each row has its own Try. A row that fails to convert is logged and dropped,
                     ' and the remaining rows are still read.
                     Try
                         ' A function id stored in the table but absent from the enum is skipped
                         ' here. A later cast would otherwise produce a value that no member
                         ' describes.
-                        If Not [Enum].IsDefined(GetType(GartaNia.Fundamentals.Enums.Function), qspvdr.FunctionId) Then
+                        If Not [Enum].IsDefined(GetType(GartaNia.Fundamentals.Enums.Function), dr.FunctionId) Then
                             Continue While
                         End If
 
-                        Dim castedValue As Enums.Function = CType(qspvdr.FunctionId, Enums.Function)
+                        Dim castedValue As Enums.Function = CType(dr.FunctionId, Enums.Function)
                         Dim obsoleteAttribute As ObsoleteAttribute = Nothing
                         ' Functions whose enum member carries ObsoleteAttribute stay in the
                         ' database but are hidden from the loaded role.
@@ -646,29 +646,29 @@ Namespace Model.Providers.Database
 
                         Dim obj As GartaNia.Fundamentals.Model.Permission.Function = Nothing
                         If type = RoleType.Administrative Then
-                            obj = New AdministrativeFunction(DatabaseProvider, CType(qspvdr.FunctionId, GartaNia.Fundamentals.Enums.Function))
+                            obj = New AdministrativeFunction(DatabaseProvider, CType(dr.FunctionId, GartaNia.Fundamentals.Enums.Function))
                         ElseIf type = RoleType.Organizational Then
-                            obj = New OrganizationalFunction(DatabaseProvider, CType(qspvdr.FunctionId, GartaNia.Fundamentals.Enums.Function))
+                            obj = New OrganizationalFunction(DatabaseProvider, CType(dr.FunctionId, GartaNia.Fundamentals.Enums.Function))
                         ElseIf type = RoleType.Template Then
-                            obj = New TemplateFunction(DatabaseProvider, CType(qspvdr.FunctionId, GartaNia.Fundamentals.Enums.Function))
+                            obj = New TemplateFunction(DatabaseProvider, CType(dr.FunctionId, GartaNia.Fundamentals.Enums.Function))
                         ElseIf type = RoleType.CustomSendTo Then
-                            obj = New CustomSendToFunction(DatabaseProvider, CType(qspvdr.FunctionId, GartaNia.Fundamentals.Enums.Function))
+                            obj = New CustomSendToFunction(DatabaseProvider, CType(dr.FunctionId, GartaNia.Fundamentals.Enums.Function))
                         ElseIf type = RoleType.SavedSearch Then
-                            obj = New SavedSearchFunction(DatabaseProvider, CType(qspvdr.FunctionId, GartaNia.Fundamentals.Enums.Function))
+                            obj = New SavedSearchFunction(DatabaseProvider, CType(dr.FunctionId, GartaNia.Fundamentals.Enums.Function))
                         ElseIf type = RoleType.SearchResultView Then
-                            obj = New SearchResultViewFunction(DatabaseProvider, CType(qspvdr.FunctionId, GartaNia.Fundamentals.Enums.Function))
+                            obj = New SearchResultViewFunction(DatabaseProvider, CType(dr.FunctionId, GartaNia.Fundamentals.Enums.Function))
                         ElseIf type = RoleType.AB Then
-                            obj = New ABFunction(DatabaseProvider, CType(qspvdr.FunctionId, GartaNia.Fundamentals.Enums.Function))
+                            obj = New ABFunction(DatabaseProvider, CType(dr.FunctionId, GartaNia.Fundamentals.Enums.Function))
                         ElseIf type = RoleType.ExternalPublishSite Then
-                            obj = New ExternalPublishSiteFunction(DatabaseProvider, CType(qspvdr.FunctionId, GartaNia.Fundamentals.Enums.Function))
+                            obj = New ExternalPublishSiteFunction(DatabaseProvider, CType(dr.FunctionId, GartaNia.Fundamentals.Enums.Function))
                         ElseIf type = RoleType.AutomaticFileCreation Then
-                            obj = New AutomaticFileCreationFunction(DatabaseProvider, CType(qspvdr.FunctionId, GartaNia.Fundamentals.Enums.Function))
+                            obj = New AutomaticFileCreationFunction(DatabaseProvider, CType(dr.FunctionId, GartaNia.Fundamentals.Enums.Function))
                         ElseIf type = RoleType.NoteProfile Then
-                            obj = New NoteProfileFunction(DatabaseProvider, CType(qspvdr.FunctionId, GartaNia.Fundamentals.Enums.Function))
+                            obj = New NoteProfileFunction(DatabaseProvider, CType(dr.FunctionId, GartaNia.Fundamentals.Enums.Function))
                         ElseIf type = RoleType.Agenda Then
-                            obj = New AgendaFunction(DatabaseProvider, CType(qspvdr.FunctionId, GartaNia.Fundamentals.Enums.Function))
+                            obj = New AgendaFunction(DatabaseProvider, CType(dr.FunctionId, GartaNia.Fundamentals.Enums.Function))
                         ElseIf type = RoleType.MetaformField Then
-                            obj = New MetaformFieldFunction(DatabaseProvider, CType(qspvdr.FunctionId, GartaNia.Fundamentals.Enums.Function))
+                            obj = New MetaformFieldFunction(DatabaseProvider, CType(dr.FunctionId, GartaNia.Fundamentals.Enums.Function))
                         End If
 
                         Records.Add(obj)
@@ -679,7 +679,7 @@ Namespace Model.Providers.Database
                     End Try
                 End While
             Finally
-                If qspvdr IsNot Nothing Then qspvdr.Close()
+                If dr IsNot Nothing Then dr.Close()
             End Try
 
             Return Records
@@ -1308,17 +1308,17 @@ Namespace Model.Providers.Database
 
         Public Overrides Function LoadAllABRoles() As GartaNiaObjectList(Of ABRole)
             Dim Records As New GartaNiaObjectList(Of ABRole)
-            Dim qspvdr As RolesLoadByType = Nothing
+            Dim dr As RolesLoadByType = Nothing
 
             Try
-                qspvdr = New RolesLoadByType(RolesLoadByType_DR(RoleType.AB))
-                While qspvdr.Read
+                dr = New RolesLoadByType(RolesLoadByType_DR(RoleType.AB))
+                While dr.Read
                     Dim objectData As New ABRole(DatabaseProvider)
-                    FillProperties(objectData, qspvdr)
+                    FillProperties(objectData, dr)
                     Records.Add(objectData)
                 End While
             Finally
-                If qspvdr IsNot Nothing Then qspvdr.Close()
+                If dr IsNot Nothing Then dr.Close()
             End Try
 
             Return Records
@@ -1664,17 +1664,17 @@ Namespace Model.Providers.Database
 
         Public Overrides Function LoadAllAgendaRoles() As GartaNiaObjectList(Of AgendaRole)
             Dim Records As New GartaNiaObjectList(Of AgendaRole)
-            Dim qspvdr As RolesLoadByType = Nothing
+            Dim dr As RolesLoadByType = Nothing
 
             Try
-                qspvdr = New RolesLoadByType(RolesLoadByType_DR(RoleType.Agenda))
-                While qspvdr.Read
+                dr = New RolesLoadByType(RolesLoadByType_DR(RoleType.Agenda))
+                While dr.Read
                     Dim objectData As New AgendaRole(DatabaseProvider)
-                    FillProperties(objectData, qspvdr)
+                    FillProperties(objectData, dr)
                     Records.Add(objectData)
                 End While
             Finally
-                If qspvdr IsNot Nothing Then qspvdr.Close()
+                If dr IsNot Nothing Then dr.Close()
             End Try
 
             Return Records
@@ -1686,17 +1686,17 @@ Namespace Model.Providers.Database
         ''' </summary>
         Public Overrides Function LoadAllowedAgendaRoles(ByVal commiteeId As Integer, ByVal userId As Integer) As GartaNiaObjectList(Of AgendaRole)
             Dim Records As New GartaNiaObjectList(Of AgendaRole)
-            Dim qspvdr As RolesLoadAllowedAgendaRoles = Nothing
+            Dim dr As RolesLoadAllowedAgendaRoles = Nothing
 
             Try
-                qspvdr = New RolesLoadAllowedAgendaRoles(RolesLoadAllowedAgendaRoles_DR(commiteeId, userId))
-                While qspvdr.Read
+                dr = New RolesLoadAllowedAgendaRoles(RolesLoadAllowedAgendaRoles_DR(commiteeId, userId))
+                While dr.Read
                     Dim objectData As New AgendaRole(DatabaseProvider)
-                    FillProperties(objectData, qspvdr)
+                    FillProperties(objectData, dr)
                     Records.Add(objectData)
                 End While
             Finally
-                If qspvdr IsNot Nothing Then qspvdr.Close()
+                If dr IsNot Nothing Then dr.Close()
             End Try
 
             Return Records
