@@ -359,7 +359,7 @@ Namespace Model.Providers.WebService
         ''' Execute_Jobs resets this to -1, so at most one of the two is active, which IsBatch
         ''' relies on.
         ''' </summary>
-        Private _Execute_Job As Fundamentals.Enums.Job = CType(-1, job)
+        Private _Execute_Job As Fundamentals.Enums.Job = job.NotInUse
         Public Property Execute_Job() As Fundamentals.Enums.Job
             Get
                 Return _Execute_Job
@@ -388,7 +388,7 @@ Namespace Model.Providers.WebService
             End Get
             Set(ByVal value As String)
                 _Execute_Jobs = value
-                _Execute_Job = CType(-1, job)
+                _Execute_Job = job.NotInUse
             End Set
         End Property
 
