@@ -613,7 +613,7 @@ Namespace Model.Providers.WebService
             request.Parameters.Add("keepDocumentCheckedOut", keepDocumentCheckedOut)
             request.Parameters.Add("cultureName", cultureName)
             request.Parameters.Add("logActionId", CInt(logActionId))
-            request.Parameters.Add("userId", CInt(userId))
+            request.Parameters.Add("userId", userId)
             request.Parameters.Add("setCurrentPublished", setCurrentPublished)
             request.Parameters.Add("lastEditedDate", lastEditedDate)
             request.Parameters.Add("publishedDate", publishedDate)
@@ -688,7 +688,7 @@ Namespace Model.Providers.WebService
             Dim request As New Provider.Request
 
             request.Parameters.Add("id", documentId)
-            request.Parameters.Add("userId", CInt(userId))
+            request.Parameters.Add("userId", userId)
             request.Parameters.Add("logActionId", CInt(logActionId))
 
             Dim response As Provider.Response = WebServiceProvider.Execute(Job.PublishDocumentByUser, request)

@@ -139,7 +139,7 @@ Public Class File
             ' A blank reply or one that is not an integer counts as 0, so 0 cannot tell an empty
             ' parent apart from a failed count.
             If Not String.IsNullOrEmpty(response.ToString()) AndAlso Integer.TryParse(response.ToString(), fileCount) Then
-                Return CInt(fileCount)
+                Return fileCount
             Else
                 Return 0
             End If

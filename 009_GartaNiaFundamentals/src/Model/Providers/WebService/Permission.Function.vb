@@ -99,7 +99,7 @@ Namespace Model.Providers.WebService
 			Dim request As Provider.Request = New Provider.Request
 			request.Parameters.Add("userId", userId)
 			request.Parameters.Add("functionId", CInt(functionId))
-			request.Parameters.Add("documentId", CInt(documentId))
+			request.Parameters.Add("documentId", documentId)
 
 			Dim response As Provider.Response = WebServiceProvider.Execute(Job.Permission_HasImplicitShortcutPermission, request)
 			If response.ServerReturnedNull Then
