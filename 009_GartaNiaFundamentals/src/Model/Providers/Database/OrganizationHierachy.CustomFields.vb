@@ -482,11 +482,11 @@ Namespace Model.Providers.Database
         ''' </summary>
         Public Overrides Function PerformSearch(search As Model.Search, cultureName As String, documentIdString As String, fileIdString As String, fileFolderIdString As String, ouFolderIDString As String) As GartaNiaObjectList(Of HierarchyItem)
             Global.GartaNia.Fundamentals.Model.MetaForms.Field.StartUsingCache()
-            Dim multipleCustomFieldsAllowed As Boolean = False
+            Dim onlyBuiltInFieldsPresent As Boolean = False
             Dim dictOfCustomFieldsAndTheirTypes As New Dictionary(Of String, Enums.Designer.BaseFieldType)
             Dim visibleColumns As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
             Dim sortCriteria As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
-            Dim arbitraryHierarchyOperators As Integer = 0
+            Dim explorerViewRowCount As Integer = 0
             Dim systemFields As GartaNiaObjectList(Of Enums.Designer.BuiltInField) = Nothing
             Dim customFields As New GartaNiaObjectList(Of Model.MetaForms.Field)
 
@@ -498,8 +498,8 @@ Namespace Model.Providers.Database
                                            visibleColumns,
                                            sortCriteria,
                                            dictOfCustomFieldsAndTheirTypes,
-                                           multipleCustomFieldsAllowed,
-                                           arbitraryHierarchyOperators,
+                                           onlyBuiltInFieldsPresent,
+                                           explorerViewRowCount,
                                            customFields,
                                            systemFields,
                                            False)
@@ -510,11 +510,11 @@ Namespace Model.Providers.Database
                             fileIdString,
                             fileFolderIdString,
                             ouFolderIDString,
-                            multipleCustomFieldsAllowed,
+                            onlyBuiltInFieldsPresent,
                             dictOfCustomFieldsAndTheirTypes,
                             visibleColumns,
                             sortCriteria,
-                            arbitraryHierarchyOperators,
+                            explorerViewRowCount,
                             customFields,
                             systemFields)
 

@@ -50,20 +50,20 @@ Namespace Model.Providers.Database
                 ' vege
                 Dim includeChildFolders As Boolean = (parentType = Enums.NodeType.Mappa AndAlso isImageFolder = Model.FileFolder.FolderTypes.Email AndAlso Not loadEmailsWithoutEmailGroups)
 
-                Dim canViewAllBuyLink As Boolean = False
+                Dim onlyBuiltInFieldsPresent As Boolean = False
 
                 Dim explorerViewFields As New Dictionary(Of String, BaseFieldType)
                 Dim explorerViewColumns As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
-                Dim explorerViewTabs As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
-                Dim personalizedDateColumnsCount As Integer = 0
+                Dim sortingColumns As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
+                Dim explorerViewRowCount As Integer = 0
                 Dim selectFileFields As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field)
 
                 Dim enabledBuiltInFields As GartaNiaObjectList(Of BuiltInField)
                 ' Only types with a column view fill the view data. For other types the column,
-                ' tab and field collections stay empty, enabledBuiltInFields stays Nothing, and
-                ' canViewAllBuyLink stays False, so every loader below must accept those values.
+                ' sorting and field collections stay empty, enabledBuiltInFields stays Nothing, and
+                ' onlyBuiltInFieldsPresent stays False, so every loader below must accept those values.
                 If ExplorerView.SupportsColumnView(parentType) Then
-                    GetExplorerViewInformation(DatabaseProvider, explorerViewId, explorerViewColumns, explorerViewTabs, explorerViewFields, canViewAllBuyLink, personalizedDateColumnsCount, selectFileFields, enabledBuiltInFields, includeChildFolders)
+                    GetExplorerViewInformation(DatabaseProvider, explorerViewId, explorerViewColumns, sortingColumns, explorerViewFields, onlyBuiltInFieldsPresent, explorerViewRowCount, selectFileFields, enabledBuiltInFields, includeChildFolders)
                 End If
 
                 Dim sortingDone As Boolean = True
@@ -103,20 +103,20 @@ Namespace Model.Providers.Database
                     returnList.AddRange(LoadFavouriteFoldesByParent(0))
 
                     If favListFilter = Enums.FavouritesListFilter.All OrElse favListFilter = Enums.FavouritesListFilter.ByBusinessUnits Then
-                        returnList.AddRange(LoadOusByParent(-1, Enums.NodeType.FavoriteFolder, explorerViewColumns, explorerViewFields, dateFormat, timeFormat, personalizedDateColumnsCount, localOffsetHoursSummer, localOffsetHoursWinter, explorerViewTabs))
+                        returnList.AddRange(LoadOusByParent(-1, Enums.NodeType.FavoriteFolder, explorerViewColumns, explorerViewFields, dateFormat, timeFormat, explorerViewRowCount, localOffsetHoursSummer, localOffsetHoursWinter, sortingColumns))
                     End If
                     If favListFilter = Enums.FavouritesListFilter.All OrElse favListFilter = Enums.FavouritesListFilter.ByFolders Then
-                        returnList.AddRange(LoadFileFoldersByParent(-1, Enums.NodeType.FavoriteFolder, isRootForOfflineFolder, explorerViewColumns, explorerViewFields, canViewAllBuyLink, dateFormat, timeFormat, personalizedDateColumnsCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, explorerViewTabs, selectFileFields, enabledBuiltInFields))
+                        returnList.AddRange(LoadFileFoldersByParent(-1, Enums.NodeType.FavoriteFolder, isRootForOfflineFolder, explorerViewColumns, explorerViewFields, onlyBuiltInFieldsPresent, dateFormat, timeFormat, explorerViewRowCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, sortingColumns, selectFileFields, enabledBuiltInFields))
                     End If
                     If favListFilter = Enums.FavouritesListFilter.All OrElse favListFilter = Enums.FavouritesListFilter.ByArchiveCabinets Then
-                        returnList.AddRange(LoadOuFoldersByParent(-1, Enums.NodeType.FavoriteFolder, explorerViewColumns, explorerViewFields, dateFormat, timeFormat, personalizedDateColumnsCount, localOffsetHoursSummer, localOffsetHoursWinter, explorerViewTabs))
+                        returnList.AddRange(LoadOuFoldersByParent(-1, Enums.NodeType.FavoriteFolder, explorerViewColumns, explorerViewFields, dateFormat, timeFormat, explorerViewRowCount, localOffsetHoursSummer, localOffsetHoursWinter, sortingColumns))
                     End If
                     If favListFilter = Enums.FavouritesListFilter.All OrElse favListFilter = Enums.FavouritesListFilter.ByCases Then
-                        returnList.AddRange(LoadFilesByParent(-1, Enums.NodeType.FavoriteFolder, 0, 0, 0, 0, False, explorerViewColumns, explorerViewFields, canViewAllBuyLink, dateFormat, timeFormat, personalizedDateColumnsCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, explorerViewTabs, fillCustomColumns, selectFileFields, enabledBuiltInFields))
+                        returnList.AddRange(LoadFilesByParent(-1, Enums.NodeType.FavoriteFolder, 0, 0, 0, 0, False, explorerViewColumns, explorerViewFields, onlyBuiltInFieldsPresent, dateFormat, timeFormat, explorerViewRowCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, sortingColumns, fillCustomColumns, selectFileFields, enabledBuiltInFields))
                     End If
                     If favListFilter = Enums.FavouritesListFilter.All OrElse favListFilter = Enums.FavouritesListFilter.ByDocuments Then
                         ' documents 
-                        returnList.AddRange(LoadDocumentsByParent(-1, Enums.NodeType.FavoriteFolder, 0, 0, 0, 0, False, explorerViewColumns, explorerViewFields, canViewAllBuyLink, dateFormat, timeFormat, personalizedDateColumnsCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, selectFileFields, enabledBuiltInFields, "", Enums.EmailGroupType.Undefined, 0, False, True, False, isPagingMode, explorerViewTabs, Model.FileFolder.FolderTypes.Regular, False, False))
+                        returnList.AddRange(LoadDocumentsByParent(-1, Enums.NodeType.FavoriteFolder, 0, 0, 0, 0, False, explorerViewColumns, explorerViewFields, onlyBuiltInFieldsPresent, dateFormat, timeFormat, explorerViewRowCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, selectFileFields, enabledBuiltInFields, "", Enums.EmailGroupType.Undefined, 0, False, True, False, isPagingMode, sortingColumns, Model.FileFolder.FolderTypes.Regular, False, False))
                     End If
                     ' Contacts appear only for the All filter. They have no filter of their own.
                     If favListFilter = Enums.FavouritesListFilter.All Then
@@ -128,23 +128,23 @@ Namespace Model.Providers.Database
 
 
                 ElseIf parentType = Enums.NodeType.FavoriteRoot And parentId = Enums.VirtualNodeType.Clipboard Then
-                    returnList.AddRange(LoadDocumentsByParent(parentId, parentType, 0, 0, 0, 0, False, explorerViewColumns, explorerViewFields, canViewAllBuyLink, dateFormat, timeFormat, personalizedDateColumnsCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, selectFileFields, enabledBuiltInFields, "", Enums.EmailGroupType.Undefined, 0, False, False, False, isPagingMode, explorerViewTabs, Model.FileFolder.FolderTypes.Regular, False, False))
+                    returnList.AddRange(LoadDocumentsByParent(parentId, parentType, 0, 0, 0, 0, False, explorerViewColumns, explorerViewFields, onlyBuiltInFieldsPresent, dateFormat, timeFormat, explorerViewRowCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, selectFileFields, enabledBuiltInFields, "", Enums.EmailGroupType.Undefined, 0, False, False, False, isPagingMode, sortingColumns, Model.FileFolder.FolderTypes.Regular, False, False))
                 ElseIf parentType = Enums.NodeType.FavoriteRoot And parentId = Enums.VirtualNodeType.AlertRoot Then
                     returnList.AddRange(LoadFileAlerts())
                     returnList.AddRange(LoadDocumentAlerts())
                 ElseIf parentType = Enums.NodeType.OrganizationUnit Then
-                    returnList.AddRange(LoadOusByParent(parentId, parentType, explorerViewColumns, explorerViewFields, dateFormat, timeFormat, personalizedDateColumnsCount, localOffsetHoursSummer, localOffsetHoursWinter, explorerViewTabs))
+                    returnList.AddRange(LoadOusByParent(parentId, parentType, explorerViewColumns, explorerViewFields, dateFormat, timeFormat, explorerViewRowCount, localOffsetHoursSummer, localOffsetHoursWinter, sortingColumns))
                     ' The organization unit with id 1 lists only its child units: no folders,
                     ' cases or shortcuts.
                     If parentId <> 1 Then
-                        returnList.AddRange(LoadOuFoldersByParent(parentId, parentType, explorerViewColumns, explorerViewFields, dateFormat, timeFormat, personalizedDateColumnsCount, localOffsetHoursSummer, localOffsetHoursWinter, explorerViewTabs))
-                        returnList.AddRange(LoadFilesByParent(parentId, parentType, documentViewId, fileViewId, nextNodeId, nextNodeType, isOffline, explorerViewColumns, explorerViewFields, canViewAllBuyLink, dateFormat, timeFormat, personalizedDateColumnsCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, explorerViewTabs, fillCustomColumns, selectFileFields, enabledBuiltInFields))
-                        returnList.AddRange(LoadFileShortCutsByParent(parentId, parentType, fileViewId, explorerViewColumns, explorerViewFields, canViewAllBuyLink, dateFormat, timeFormat, personalizedDateColumnsCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, explorerViewTabs, selectFileFields, enabledBuiltInFields))
+                        returnList.AddRange(LoadOuFoldersByParent(parentId, parentType, explorerViewColumns, explorerViewFields, dateFormat, timeFormat, explorerViewRowCount, localOffsetHoursSummer, localOffsetHoursWinter, sortingColumns))
+                        returnList.AddRange(LoadFilesByParent(parentId, parentType, documentViewId, fileViewId, nextNodeId, nextNodeType, isOffline, explorerViewColumns, explorerViewFields, onlyBuiltInFieldsPresent, dateFormat, timeFormat, explorerViewRowCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, sortingColumns, fillCustomColumns, selectFileFields, enabledBuiltInFields))
+                        returnList.AddRange(LoadFileShortCutsByParent(parentId, parentType, fileViewId, explorerViewColumns, explorerViewFields, onlyBuiltInFieldsPresent, dateFormat, timeFormat, explorerViewRowCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, sortingColumns, selectFileFields, enabledBuiltInFields))
                     End If
                 ElseIf parentType = Enums.NodeType.Torzs Then
-                    returnList.AddRange(LoadOuFoldersByParent(parentId, parentType, explorerViewColumns, explorerViewFields, dateFormat, timeFormat, personalizedDateColumnsCount, localOffsetHoursSummer, localOffsetHoursWinter, explorerViewTabs))
-                    returnList.AddRange(LoadFilesByParent(parentId, parentType, documentViewId, fileViewId, nextNodeId, nextNodeType, isOffline, explorerViewColumns, explorerViewFields, canViewAllBuyLink, dateFormat, timeFormat, personalizedDateColumnsCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, explorerViewTabs, fillCustomColumns, selectFileFields, enabledBuiltInFields))
-                    returnList.AddRange(LoadFileShortCutsByParent(parentId, parentType, fileViewId, explorerViewColumns, explorerViewFields, canViewAllBuyLink, dateFormat, timeFormat, personalizedDateColumnsCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, explorerViewTabs, selectFileFields, enabledBuiltInFields))
+                    returnList.AddRange(LoadOuFoldersByParent(parentId, parentType, explorerViewColumns, explorerViewFields, dateFormat, timeFormat, explorerViewRowCount, localOffsetHoursSummer, localOffsetHoursWinter, sortingColumns))
+                    returnList.AddRange(LoadFilesByParent(parentId, parentType, documentViewId, fileViewId, nextNodeId, nextNodeType, isOffline, explorerViewColumns, explorerViewFields, onlyBuiltInFieldsPresent, dateFormat, timeFormat, explorerViewRowCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, sortingColumns, fillCustomColumns, selectFileFields, enabledBuiltInFields))
+                    returnList.AddRange(LoadFileShortCutsByParent(parentId, parentType, fileViewId, explorerViewColumns, explorerViewFields, onlyBuiltInFieldsPresent, dateFormat, timeFormat, explorerViewRowCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, sortingColumns, selectFileFields, enabledBuiltInFields))
                 ElseIf parentType = Enums.NodeType.TemplateEdit Then
                     ' TemplateEdit is tested before the generic template-folder check, so it
                     ' always gets the favourite templates instead.
@@ -171,20 +171,20 @@ Namespace Model.Providers.Database
                         returnList.AddRange(LoadContactsByParent(parentId, parentType, 0, 0, 0, 0))
                     End If
                     If favListFilter = Enums.FavouritesListFilter.All OrElse favListFilter = Enums.FavouritesListFilter.ByBusinessUnits Then
-                        returnList.AddRange(LoadOusByParent(parentId, parentType, explorerViewColumns, explorerViewFields, dateFormat, timeFormat, personalizedDateColumnsCount, localOffsetHoursSummer, localOffsetHoursWinter, explorerViewTabs))
+                        returnList.AddRange(LoadOusByParent(parentId, parentType, explorerViewColumns, explorerViewFields, dateFormat, timeFormat, explorerViewRowCount, localOffsetHoursSummer, localOffsetHoursWinter, sortingColumns))
                     End If
                     If favListFilter = Enums.FavouritesListFilter.All OrElse favListFilter = Enums.FavouritesListFilter.ByArchiveCabinets Then
-                        returnList.AddRange(LoadOuFoldersByParent(parentId, parentType, explorerViewColumns, explorerViewFields, dateFormat, timeFormat, personalizedDateColumnsCount, localOffsetHoursSummer, localOffsetHoursWinter, explorerViewTabs))
+                        returnList.AddRange(LoadOuFoldersByParent(parentId, parentType, explorerViewColumns, explorerViewFields, dateFormat, timeFormat, explorerViewRowCount, localOffsetHoursSummer, localOffsetHoursWinter, sortingColumns))
                     End If
                     If favListFilter = Enums.FavouritesListFilter.All OrElse favListFilter = Enums.FavouritesListFilter.ByFolders Then
-                        returnList.AddRange(LoadFileFoldersByParent(parentId, parentType, isRootForOfflineFolder, explorerViewColumns, explorerViewFields, canViewAllBuyLink, dateFormat, timeFormat, personalizedDateColumnsCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, explorerViewTabs, selectFileFields, enabledBuiltInFields))
+                        returnList.AddRange(LoadFileFoldersByParent(parentId, parentType, isRootForOfflineFolder, explorerViewColumns, explorerViewFields, onlyBuiltInFieldsPresent, dateFormat, timeFormat, explorerViewRowCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, sortingColumns, selectFileFields, enabledBuiltInFields))
                     End If
                     If favListFilter = Enums.FavouritesListFilter.All OrElse favListFilter = Enums.FavouritesListFilter.ByCases Then
-                        returnList.AddRange(LoadFilesByParent(parentId, parentType, 0, 0, 0, 0, False, explorerViewColumns, explorerViewFields, canViewAllBuyLink, dateFormat, timeFormat, personalizedDateColumnsCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, explorerViewTabs, fillCustomColumns, selectFileFields, enabledBuiltInFields))
+                        returnList.AddRange(LoadFilesByParent(parentId, parentType, 0, 0, 0, 0, False, explorerViewColumns, explorerViewFields, onlyBuiltInFieldsPresent, dateFormat, timeFormat, explorerViewRowCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, sortingColumns, fillCustomColumns, selectFileFields, enabledBuiltInFields))
                     End If
                     If favListFilter = Enums.FavouritesListFilter.All OrElse favListFilter = Enums.FavouritesListFilter.ByDocuments Then
                         ' documents
-                        returnList.AddRange(LoadDocumentsByParent(parentId, parentType, 0, 0, 0, 0, False, explorerViewColumns, explorerViewFields, canViewAllBuyLink, dateFormat, timeFormat, personalizedDateColumnsCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, selectFileFields, enabledBuiltInFields, "", Enums.EmailGroupType.Undefined, 0, False, False, False, isPagingMode, explorerViewTabs, Model.FileFolder.FolderTypes.Regular, False, False))
+                        returnList.AddRange(LoadDocumentsByParent(parentId, parentType, 0, 0, 0, 0, False, explorerViewColumns, explorerViewFields, onlyBuiltInFieldsPresent, dateFormat, timeFormat, explorerViewRowCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, selectFileFields, enabledBuiltInFields, "", Enums.EmailGroupType.Undefined, 0, False, False, False, isPagingMode, sortingColumns, Model.FileFolder.FolderTypes.Regular, False, False))
                     End If
                     returnList.AddRange(LoadSavedSearchesByParent(parentId, parentType, 0, 0, 0, 0))
 
@@ -192,90 +192,90 @@ Namespace Model.Providers.Database
                     ' Email folders that group child folders are handled before the Dosszie and
                     ' generic branches. This loader receives the list and all parameters and fills
                     ' the list itself.
-                    LoadEmailFolderItemsByParent(returnList, explorerViewColumns, personalizedDateColumnsCount, explorerViewFields, canViewAllBuyLink, sortingDone, parentId, parentType, documentViewId, fileViewId, nextNodeId, nextNodeType, isOffline, logAction, loadOnlyPublishedTemplates, isOpenedFromFavouriteTab, isRootForOfflineFolder, shortCutId, explorerViewId, dateFormat, timeFormat, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, isImageFolder, emailGroup, emailGroupName, loadAllEmailGroupDocuments, loadCustomData, loadItemsForEmailGroup, loadEmailsWithoutEmailGroups, expandEmailConversation, emailConversationToExpand, isPagingMode, explorerViewTabs, selectFileFields, enabledBuiltInFields)
+                    LoadEmailFolderItemsByParent(returnList, explorerViewColumns, explorerViewRowCount, explorerViewFields, onlyBuiltInFieldsPresent, sortingDone, parentId, parentType, documentViewId, fileViewId, nextNodeId, nextNodeType, isOffline, logAction, loadOnlyPublishedTemplates, isOpenedFromFavouriteTab, isRootForOfflineFolder, shortCutId, explorerViewId, dateFormat, timeFormat, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, isImageFolder, emailGroup, emailGroupName, loadAllEmailGroupDocuments, loadCustomData, loadItemsForEmailGroup, loadEmailsWithoutEmailGroups, expandEmailConversation, emailConversationToExpand, isPagingMode, sortingColumns, selectFileFields, enabledBuiltInFields)
 
                 ElseIf parentType = Enums.NodeType.Dosszie Then
-                    returnList.AddRange(LoadDocumentsByParent(parentId, parentType, documentViewId, fileViewId, nextNodeId, nextNodeType, isOffline, explorerViewColumns, explorerViewFields, canViewAllBuyLink, dateFormat, timeFormat, personalizedDateColumnsCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, selectFileFields, enabledBuiltInFields, "", Enums.EmailGroupType.Undefined, 0, False, True, False, isPagingMode, explorerViewTabs, Model.FileFolder.FolderTypes.Regular, False, False))
+                    returnList.AddRange(LoadDocumentsByParent(parentId, parentType, documentViewId, fileViewId, nextNodeId, nextNodeType, isOffline, explorerViewColumns, explorerViewFields, onlyBuiltInFieldsPresent, dateFormat, timeFormat, explorerViewRowCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, selectFileFields, enabledBuiltInFields, "", Enums.EmailGroupType.Undefined, 0, False, True, False, isPagingMode, sortingColumns, Model.FileFolder.FolderTypes.Regular, False, False))
                     ' Offline loading skips all shortcuts and keeps only the documents themselves.
                     If Not isOffline Then
-                        returnList.AddRange(LoadDocumentShortCutsByParent(parentId, parentType, documentViewId, explorerViewColumns, explorerViewFields, canViewAllBuyLink, dateFormat, timeFormat, personalizedDateColumnsCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, selectFileFields, enabledBuiltInFields, "", Enums.EmailGroupType.Undefined, 0, False, False, explorerViewTabs, False))
+                        returnList.AddRange(LoadDocumentShortCutsByParent(parentId, parentType, documentViewId, explorerViewColumns, explorerViewFields, onlyBuiltInFieldsPresent, dateFormat, timeFormat, explorerViewRowCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, selectFileFields, enabledBuiltInFields, "", Enums.EmailGroupType.Undefined, 0, False, False, sortingColumns, False))
 
                         ' Within this branch parentType is always Dosszie, so only shortCutId
                         ' decides whether the saved search's document shortcuts are appended.
                         If shortCutId > 0 Then
                             If (parentType = Enums.NodeType.Dosszie OrElse parentType = Enums.NodeType.SavedSearch) Then
-                                returnList.AddRange(LoadDocumentShortCutsByParent(shortCutId, Enums.NodeType.SavedSearch, documentViewId, explorerViewColumns, explorerViewFields, canViewAllBuyLink, dateFormat, timeFormat, personalizedDateColumnsCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, selectFileFields, enabledBuiltInFields, "", Enums.EmailGroupType.Undefined, 0, False, False, explorerViewTabs, False))
+                                returnList.AddRange(LoadDocumentShortCutsByParent(shortCutId, Enums.NodeType.SavedSearch, documentViewId, explorerViewColumns, explorerViewFields, onlyBuiltInFieldsPresent, dateFormat, timeFormat, explorerViewRowCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, selectFileFields, enabledBuiltInFields, "", Enums.EmailGroupType.Undefined, 0, False, False, sortingColumns, False))
                             End If
                         End If
                     End If
                 ElseIf parentType = Enums.NodeType.Researcher OrElse parentType = Enums.NodeType.Meeting OrElse parentType = Enums.NodeType.Arrangements OrElse parentType = Enums.NodeType.AgendaTemplate Then
 
-                    returnList.AddRange(LoadAgendaItemsByMeeting(parentType, parentId, documentViewId, fileViewId, nextNodeId, nextNodeType, explorerViewColumns, explorerViewFields, canViewAllBuyLink, dateFormat, timeFormat, personalizedDateColumnsCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, selectFileFields, enabledBuiltInFields, False))
+                    returnList.AddRange(LoadAgendaItemsByMeeting(parentType, parentId, documentViewId, fileViewId, nextNodeId, nextNodeType, explorerViewColumns, explorerViewFields, onlyBuiltInFieldsPresent, dateFormat, timeFormat, explorerViewRowCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, selectFileFields, enabledBuiltInFields, False))
                 ElseIf Enums.Convert.CanCovertNodeTypeToAgendaCommitteeChild(parentType) Then
-                    returnList.AddRange(LoadAgendaItemsByParent(parentId, parentType, documentViewId, fileViewId, nextNodeId, nextNodeType, explorerViewColumns, explorerViewFields, canViewAllBuyLink, dateFormat, timeFormat, personalizedDateColumnsCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, selectFileFields, enabledBuiltInFields, False))
+                    returnList.AddRange(LoadAgendaItemsByParent(parentId, parentType, documentViewId, fileViewId, nextNodeId, nextNodeType, explorerViewColumns, explorerViewFields, onlyBuiltInFieldsPresent, dateFormat, timeFormat, explorerViewRowCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, selectFileFields, enabledBuiltInFields, False))
                 ElseIf showAllDocumentsInCase Then
-                    returnList.AddRange(LoadDocumentsByParent(parentId, parentType, documentViewId, fileViewId, nextNodeId, nextNodeType, isOffline, explorerViewColumns, explorerViewFields, canViewAllBuyLink, dateFormat, timeFormat, personalizedDateColumnsCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, selectFileFields, enabledBuiltInFields, "", Enums.EmailGroupType.Undefined, 0, False, True, False, isPagingMode, explorerViewTabs, isImageFolder, showAllDocumentsInCase, False))
+                    returnList.AddRange(LoadDocumentsByParent(parentId, parentType, documentViewId, fileViewId, nextNodeId, nextNodeType, isOffline, explorerViewColumns, explorerViewFields, onlyBuiltInFieldsPresent, dateFormat, timeFormat, explorerViewRowCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, selectFileFields, enabledBuiltInFields, "", Enums.EmailGroupType.Undefined, 0, False, True, False, isPagingMode, sortingColumns, isImageFolder, showAllDocumentsInCase, False))
                 Else
                     ' The generic order is folders, form folders, cases, case shortcuts, documents
                     ' and document shortcuts. Offline mode drops the form folders and both
                     ' shortcut kinds.
-                    returnList.AddRange(LoadFileFoldersByParent(parentId, parentType, isRootForOfflineFolder, explorerViewColumns, explorerViewFields, canViewAllBuyLink, dateFormat, timeFormat, personalizedDateColumnsCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, explorerViewTabs, selectFileFields, enabledBuiltInFields))
+                    returnList.AddRange(LoadFileFoldersByParent(parentId, parentType, isRootForOfflineFolder, explorerViewColumns, explorerViewFields, onlyBuiltInFieldsPresent, dateFormat, timeFormat, explorerViewRowCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, sortingColumns, selectFileFields, enabledBuiltInFields))
 
                     If Not isOffline Then
-                        returnList.AddRange(LoadFormFoldersByParent(parentId, parentType, explorerViewColumns, explorerViewFields, dateFormat, timeFormat, personalizedDateColumnsCount, localOffsetHoursSummer, localOffsetHoursWinter, explorerViewTabs))
+                        returnList.AddRange(LoadFormFoldersByParent(parentId, parentType, explorerViewColumns, explorerViewFields, dateFormat, timeFormat, explorerViewRowCount, localOffsetHoursSummer, localOffsetHoursWinter, sortingColumns))
                     End If
 
-                    returnList.AddRange(LoadFilesByParent(parentId, parentType, documentViewId, fileViewId, nextNodeId, nextNodeType, isOffline, explorerViewColumns, explorerViewFields, canViewAllBuyLink, dateFormat, timeFormat, personalizedDateColumnsCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, explorerViewTabs, fillCustomColumns, selectFileFields, enabledBuiltInFields))
+                    returnList.AddRange(LoadFilesByParent(parentId, parentType, documentViewId, fileViewId, nextNodeId, nextNodeType, isOffline, explorerViewColumns, explorerViewFields, onlyBuiltInFieldsPresent, dateFormat, timeFormat, explorerViewRowCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, sortingColumns, fillCustomColumns, selectFileFields, enabledBuiltInFields))
 
                     If Not isOffline Then
                         ' filealias
-                        returnList.AddRange(LoadFileShortCutsByParent(parentId, parentType, fileViewId, explorerViewColumns, explorerViewFields, canViewAllBuyLink, dateFormat, timeFormat, personalizedDateColumnsCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, explorerViewTabs, selectFileFields, enabledBuiltInFields))
+                        returnList.AddRange(LoadFileShortCutsByParent(parentId, parentType, fileViewId, explorerViewColumns, explorerViewFields, onlyBuiltInFieldsPresent, dateFormat, timeFormat, explorerViewRowCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, sortingColumns, selectFileFields, enabledBuiltInFields))
                     End If
 
-                    returnList.AddRange(LoadDocumentsByParent(parentId, parentType, documentViewId, fileViewId, nextNodeId, nextNodeType, isOffline, explorerViewColumns, explorerViewFields, canViewAllBuyLink, dateFormat, timeFormat, personalizedDateColumnsCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, selectFileFields, enabledBuiltInFields, "", Enums.EmailGroupType.Undefined, 0, False, True, False, isPagingMode, explorerViewTabs, isImageFolder, False, False))
+                    returnList.AddRange(LoadDocumentsByParent(parentId, parentType, documentViewId, fileViewId, nextNodeId, nextNodeType, isOffline, explorerViewColumns, explorerViewFields, onlyBuiltInFieldsPresent, dateFormat, timeFormat, explorerViewRowCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, selectFileFields, enabledBuiltInFields, "", Enums.EmailGroupType.Undefined, 0, False, True, False, isPagingMode, sortingColumns, isImageFolder, False, False))
 
                     If Not isOffline Then
                         ' document alias
 
-                        returnList.AddRange(LoadDocumentShortCutsByParent(parentId, parentType, documentViewId, explorerViewColumns, explorerViewFields, canViewAllBuyLink, dateFormat, timeFormat, personalizedDateColumnsCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, selectFileFields, enabledBuiltInFields, "", Enums.EmailGroupType.Undefined, 0, False, False, explorerViewTabs, False))
+                        returnList.AddRange(LoadDocumentShortCutsByParent(parentId, parentType, documentViewId, explorerViewColumns, explorerViewFields, onlyBuiltInFieldsPresent, dateFormat, timeFormat, explorerViewRowCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, selectFileFields, enabledBuiltInFields, "", Enums.EmailGroupType.Undefined, 0, False, False, sortingColumns, False))
 
                         ' A Dosszie parent never reaches this branch, so the check passes only for
                         ' a SavedSearch parent with a positive shortCutId.
                         If shortCutId > 0 Then
                             If (parentType = Enums.NodeType.Dosszie OrElse parentType = Enums.NodeType.SavedSearch) Then
-                                returnList.AddRange(LoadDocumentShortCutsByParent(shortCutId, Enums.NodeType.SavedSearch, documentViewId, explorerViewColumns, explorerViewFields, canViewAllBuyLink, dateFormat, timeFormat, personalizedDateColumnsCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, selectFileFields, enabledBuiltInFields, "", Enums.EmailGroupType.Undefined, 0, False, False, explorerViewTabs, False))
+                                returnList.AddRange(LoadDocumentShortCutsByParent(shortCutId, Enums.NodeType.SavedSearch, documentViewId, explorerViewColumns, explorerViewFields, onlyBuiltInFieldsPresent, dateFormat, timeFormat, explorerViewRowCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, selectFileFields, enabledBuiltInFields, "", Enums.EmailGroupType.Undefined, 0, False, False, sortingColumns, False))
                             End If
                         End If
 
                     End If
 
                 End If
-                Dim onlyRootElements As Boolean = False
+                Dim isSimpleColumnViewSorting As Boolean = False
 
-                onlyRootElements = explorerViewTabs.IsSimpleColumnViewSorting
+                isSimpleColumnViewSorting = sortingColumns.IsSimpleColumnViewSorting
 
                 ' sortingDone starts True and is handed to the email folder loader; on every other
                 ' path it is still True here.
                 If sortingDone Then
 
-                    ' A saved view with more than one tab sorts by those tabs. With no view, only
-                    ' the list's SortingType is set, and the list is sorted only when the tabs ask
-                    ' for simple column sorting. A view with one tab and no simple sorting keeps
+                    ' A saved view with more than one sorting column sorts by those columns. With no view, only
+                    ' the list's SortingType is set, and the list is sorted only when the sorting columns ask
+                    ' for simple column sorting. A view with one sorting column and no simple sorting keeps
                     ' the order in which the loaders appended items.
-                    If explorerViewId > 0 AndAlso explorerViewTabs IsNot Nothing AndAlso explorerViewTabs.Count > 1 Then
+                    If explorerViewId > 0 AndAlso sortingColumns IsNot Nothing AndAlso sortingColumns.Count > 1 Then
 
                         returnList.SortingType = SortingType
-                        returnList.Sort(explorerViewTabs, False, cultureName)
+                        returnList.Sort(sortingColumns, False, cultureName)
 
-                    ElseIf explorerViewId = 0 OrElse onlyRootElements Then
+                    ElseIf explorerViewId = 0 OrElse isSimpleColumnViewSorting Then
 
                         If (parentType = Enums.NodeType.Organization) Then
                             Dim fileSortList = Global.GartaNia.Fundamentals.Model.File.GetSortingOrder(DatabaseProvider, parentId)
 
                         End If
                         returnList.SortingType = SortingType
-                        If onlyRootElements Then
-                            returnList.Sort(explorerViewTabs, False, cultureName)
+                        If isSimpleColumnViewSorting Then
+                            returnList.Sort(sortingColumns, False, cultureName)
                         End If
                     End If
                 End If

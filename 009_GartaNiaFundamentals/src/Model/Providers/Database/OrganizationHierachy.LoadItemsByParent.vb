@@ -258,7 +258,7 @@ Namespace Model.Providers.Database
         ''' </summary>
         Public Overrides Function LoadAttachmentsByParents(parentIds As String, parentTypes As String, explorerViewId As Integer) As GartaNiaObjectList(Of HierarchyItem)
             Dim loadKeresztrejtek = False
-            Dim loadCorrespondentText = False
+            Dim onlyBuiltInFieldsPresent = False
             Dim fieldNameTypes As New Dictionary(Of String, BaseFieldType)
 
             Dim columns As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
@@ -267,9 +267,9 @@ Namespace Model.Providers.Database
             Dim metaFieldList As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field)
             Dim builtInFieldList As GartaNiaObjectList(Of BuiltInField) = Nothing
 
-            Dim localOffsetHours As Integer = 0
+            Dim explorerViewRowCount As Integer = 0
 
-            GetExplorerViewInformation(DatabaseProvider, explorerViewId, columns, sortingColumns, fieldNameTypes, loadCorrespondentText, localOffsetHours, metaFieldList, builtInFieldList, loadKeresztrejtek)
+            GetExplorerViewInformation(DatabaseProvider, explorerViewId, columns, sortingColumns, fieldNameTypes, onlyBuiltInFieldsPresent, explorerViewRowCount, metaFieldList, builtInFieldList, loadKeresztrejtek)
 
             Dim result As New GartaNiaObjectList(Of HierarchyItem)()
 

@@ -77,29 +77,29 @@ Namespace Model.Providers.Database
       Dim data As OrganizationHierarchy_LoadHierarchyItemsForContact
       Dim extractors As FieldExtractorCache
       Dim result As GartaNiaObjectList(Of HierarchyItem) = New GartaNiaObjectList(Of HierarchyItem)
-      Dim userReadableFieldIndex As Boolean
+      Dim onlyBuiltInFieldsPresent As Boolean
       Dim controlTypeById As Dictionary(Of String, Enums.Designer.BaseFieldType)
       Dim Columns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
       Dim SortColumns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
-      Dim MetaFormId As Integer
+      Dim explorerViewRowCount As Integer
       Dim metafieldList As GartaNiaObjectList(Of Fundamentals.Model.MetaForms.Field)
       Dim builtInFields As GartaNiaObjectList(Of GartaNia.Fundamentals.Enums.Designer.BuiltInField)
 
       Try
         data = New OrganizationHierarchy_LoadHierarchyItemsForContact(OrganizationHierarchy_LoadHierarchyItemsForContact_DR(contactId, partIdForFile, partIdForDocument, tableId))
 
-        userReadableFieldIndex = False
+        onlyBuiltInFieldsPresent = False
         controlTypeById = New Dictionary(Of String, Enums.Designer.BaseFieldType)
         Columns = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
         SortColumns = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
-        MetaFormId = 0
+        explorerViewRowCount = 0
         metafieldList = New GartaNiaObjectList(Of Fundamentals.Model.MetaForms.Field)
 
         ' Column data is read only when the contact user list supports a column view. Otherwise
-        ' Columns, SortColumns and controlTypeById stay empty, MetaFormId stays 0, and the later
+        ' Columns, SortColumns and controlTypeById stay empty, explorerViewRowCount stays 0, and the later
         ' fill calls get no columns to populate.
         If Fundamentals.Model.Explorers.ExplorerView.SupportsColumnView(Enums.NodeType.OU_ContactUserList) Then
-          GetExplorerViewInformation(DatabaseProvider, explorerViewId, Columns, SortColumns, controlTypeById, userReadableFieldIndex, MetaFormId, metafieldList, builtInFields, False)
+          GetExplorerViewInformation(DatabaseProvider, explorerViewId, Columns, SortColumns, controlTypeById, onlyBuiltInFieldsPresent, explorerViewRowCount, metafieldList, builtInFields, False)
         End If
 
         ' One extractor cache per call is shared by every row so the extractors are not rebuilt
@@ -117,7 +117,7 @@ Namespace Model.Providers.Database
                 FillProperties(file, data)
                 ' The first four arguments are typed slots. A file goes in the second slot and the
                 ' others are Nothing, while a document goes in the first.
-                FillCustomColumnsProperties(Nothing, file, Nothing, Nothing, Columns, controlTypeById, userReadableFieldIndex, dateFormat, timeFormat, MetaFormId, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, extractors, DatabaseProvider, metafieldList, builtInFields, False)
+                FillCustomColumnsProperties(Nothing, file, Nothing, Nothing, Columns, controlTypeById, onlyBuiltInFieldsPresent, dateFormat, timeFormat, explorerViewRowCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, extractors, DatabaseProvider, metafieldList, builtInFields, False)
                 'Loaded as OU child...
                 file.IsShortCut = False
                 result.Add(file)
@@ -125,7 +125,7 @@ Namespace Model.Providers.Database
               Case Enums.TableId.tblDocument
                 Dim doc As HierachyItems.Organization.Document = New HierachyItems.Organization.Document(DatabaseProvider)
                 FillProperties(doc, data)
-                FillCustomColumnsProperties(doc, Nothing, Nothing, Nothing, Columns, controlTypeById, userReadableFieldIndex, dateFormat, timeFormat, MetaFormId, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, extractors, DatabaseProvider, metafieldList, builtInFields, False)
+                FillCustomColumnsProperties(doc, Nothing, Nothing, Nothing, Columns, controlTypeById, onlyBuiltInFieldsPresent, dateFormat, timeFormat, explorerViewRowCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, extractors, DatabaseProvider, metafieldList, builtInFields, False)
                 result.Add(doc)
 
               Case Else

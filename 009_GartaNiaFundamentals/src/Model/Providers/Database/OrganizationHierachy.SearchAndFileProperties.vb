@@ -103,8 +103,8 @@ Namespace Model.Providers.Database
                 Dim interval As Long = (endTime.Ticks - startTime.Ticks) \ 10000
                 ' This item is not a search hit. Its DisplayName carries the measured time, and it
                 ' is returned as the first element of the list.
-                Dim hoveredNode As HierarchyItem = New Organization.Document(Provider)
-                hoveredNode.DisplayName = interval.ToString()
+                Dim timingItem As HierarchyItem = New Organization.Document(Provider)
+                timingItem.DisplayName = interval.ToString()
                 Dim fieldExtractionCache As GartaNia.Fundamentals.Model.FieldExtractorCache = Nothing
 
                 Dim sortingDateTime As DateTime = DateTime.Now
@@ -169,7 +169,7 @@ Namespace Model.Providers.Database
 
                 ' The timing item is inserted only after sorting so it stays at index 0, where the
                 ' Finally block reads it back.
-                result.Insert(0, hoveredNode)
+                result.Insert(0, timingItem)
                 searchCompleted = True
             Catch ex As Exception
                 If reader IsNot Nothing Then
