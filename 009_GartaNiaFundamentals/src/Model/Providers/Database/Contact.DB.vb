@@ -265,13 +265,13 @@ Namespace Model.Providers.Database
             ' Unlike LoadFiltered, this applies no disabled or table-type filter of its own. Every
             ' Person or Company row from the procedure is filled and added.
             Dim objectList As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.AddressBook.Contact) = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.AddressBook.Contact)()
-            Dim customPropertiesTasks As FieldExtractorCache
+            Dim fieldExtractorCache As FieldExtractorCache
             Dim customFields As Dictionary(Of String, GartaNia.Fundamentals.Enums.Designer.BaseFieldType)
-            Dim customFieldsShowInExplorerAsDisplayName As Boolean
+            Dim onlyBuiltInFieldsPresent As Boolean
             Dim explorerViewColumns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
-            Dim explorerViewExtensionColumns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
+            Dim sortingColumns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
             Dim explorerViewCustomColumns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
-            Dim explorerViewPercentColumns As Integer
+            Dim explorerViewRowCount As Integer
             Dim viewFields As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field) = Nothing
             Dim viewBuiltInFields As GartaNiaObjectList(Of GartaNia.Fundamentals.Enums.Designer.BuiltInField) = Nothing
 
@@ -279,12 +279,12 @@ Namespace Model.Providers.Database
             ' of explorerViewColumns later decides whether the custom-property pass runs at all.
             customFields = New System.Collections.Generic.Dictionary(Of String, GartaNia.Fundamentals.Enums.Designer.BaseFieldType)
             explorerViewColumns = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
-            explorerViewExtensionColumns = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
+            sortingColumns = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
             explorerViewCustomColumns = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
 
             'We need all explorer view columns and to be able to check if we need custom properties for every record
             'Only Related Contacts explorer view may have custom columns and address columns. Search explorer view may have columns from extended tables.
-            OrganizationHierachy.GetExplorerViewInformation(DatabaseProvider, explorerViewId, explorerViewColumns, explorerViewExtensionColumns, customFields, customFieldsShowInExplorerAsDisplayName, explorerViewPercentColumns,
+            OrganizationHierachy.GetExplorerViewInformation(DatabaseProvider, explorerViewId, explorerViewColumns, sortingColumns, customFields, onlyBuiltInFieldsPresent, explorerViewRowCount,
                                                             viewFields, viewBuiltInFields,
                                                             False)
 
@@ -330,8 +330,8 @@ Namespace Model.Providers.Database
                     ' the task's own exception rather than an AggregateException. The reader and
                     ' its connection stay open until it finishes, because only the Finally below
                     ' closes them.
-                    ContactCustomPropertiesRunAsync(objectList, explorerViewColumns, customFields, customFieldsShowInExplorerAsDisplayName, dateFormat, timeFormat, explorerViewPercentColumns,
-                                                    localOffsetHoursSummer, localOffsetHoursWinter, cultureName, customPropertiesTasks).GetAwaiter().GetResult()
+                    ContactCustomPropertiesRunAsync(objectList, explorerViewColumns, customFields, onlyBuiltInFieldsPresent, dateFormat, timeFormat, explorerViewRowCount,
+                                                    localOffsetHoursSummer, localOffsetHoursWinter, cultureName, fieldExtractorCache).GetAwaiter().GetResult()
 
                 End If
 
@@ -491,13 +491,13 @@ Namespace Model.Providers.Database
 
             Dim objectList As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.AddressBook.Contact) = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.AddressBook.Contact)()
             Dim debugString As String = String.Empty
-            Dim customPropertiesTasks As FieldExtractorCache
+            Dim fieldExtractorCache As FieldExtractorCache
             Dim customFields As Dictionary(Of String, GartaNia.Fundamentals.Enums.Designer.BaseFieldType)
-            Dim customFieldsShowInExplorerAsDisplayName As Boolean
+            Dim onlyBuiltInFieldsPresent As Boolean
             Dim explorerViewColumns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
-            Dim explorerViewExtensionColumns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
+            Dim sortingColumns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
             Dim explorerViewCustomColumns As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
-            Dim explorerViewPercentColumns As Integer
+            Dim explorerViewRowCount As Integer
             Dim viewFields As GartaNiaObjectList(Of GartaNia.Fundamentals.Model.MetaForms.Field) = Nothing
             Dim viewBuiltInFields As GartaNiaObjectList(Of GartaNia.Fundamentals.Enums.Designer.BuiltInField) = Nothing
 
@@ -506,12 +506,12 @@ Namespace Model.Providers.Database
             ' below.
             customFields = New System.Collections.Generic.Dictionary(Of String, GartaNia.Fundamentals.Enums.Designer.BaseFieldType)
             explorerViewColumns = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
-            explorerViewExtensionColumns = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
+            sortingColumns = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
             explorerViewCustomColumns = New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
 
             'We need all explorer view columns and to be able to check if we need custom properties for every record
             'Only Related Contacts explorer view may have custom columns and address columns. Search explorer view may have columns from extended tables.
-            OrganizationHierachy.GetExplorerViewInformation(DatabaseProvider, explorerViewId, explorerViewColumns, explorerViewExtensionColumns, customFields, customFieldsShowInExplorerAsDisplayName, explorerViewPercentColumns,
+            OrganizationHierachy.GetExplorerViewInformation(DatabaseProvider, explorerViewId, explorerViewColumns, sortingColumns, customFields, onlyBuiltInFieldsPresent, explorerViewRowCount,
                                                             viewFields, viewBuiltInFields,
                                                             False)
             Dim dr As ContactLoadFiltered
@@ -584,8 +584,8 @@ Namespace Model.Providers.Database
 
                 'Custom properties
                 If explorerViewColumns IsNot Nothing AndAlso explorerViewColumns.Count > 0 Then
-                    ContactCustomPropertiesRunAsync((objectList), explorerViewColumns, customFields, customFieldsShowInExplorerAsDisplayName, dateFormat, timeFormat, explorerViewPercentColumns,
-                                                     localOffsetHoursSummer, localOffsetHoursWinter, cultureName, customPropertiesTasks).GetAwaiter().GetResult()
+                    ContactCustomPropertiesRunAsync((objectList), explorerViewColumns, customFields, onlyBuiltInFieldsPresent, dateFormat, timeFormat, explorerViewRowCount,
+                                                     localOffsetHoursSummer, localOffsetHoursWinter, cultureName, fieldExtractorCache).GetAwaiter().GetResult()
                 End If
 
             Finally

@@ -255,20 +255,20 @@ Namespace Model.Providers.Database
                 End If
             End If
 
-            Dim primaryOnly As Boolean
+            Dim onlyBuiltInFieldsPresent As Boolean
             Dim searchFields As New Dictionary(Of String, Fundamentals.Enums.Designer.BaseFieldType)
             Dim listColumns As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
             Dim grid1Columns As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
             Dim listColumns2 As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)
-            Dim tableIdEnumBuiltinExplorer As Integer = 0
+            Dim explorerViewRowCount As Integer = 0
             Dim metaFormFields As GartaNiaObjectList(Of Fundamentals.Model.MetaForms.Field) = Nothing
             Dim builtinFields As GartaNiaObjectList(Of Fundamentals.Enums.Designer.BuiltInField) = Nothing
 
-            ' GetExplorerViewInformation fills the column lists, search fields, primaryOnly and
-            ' the table id through its ByRef arguments; with no view they stay empty and the
+            ' GetExplorerViewInformation fills the column lists, search fields, onlyBuiltInFieldsPresent and
+            ' the row count through its ByRef arguments; with no view they stay empty and the
             ' custom-property step is skipped.
             If explorerViewId > 0 Then
-                OrganizationHierachy.GetExplorerViewInformation(DatabaseProvider, explorerViewId, listColumns, grid1Columns, searchFields, primaryOnly, tableIdEnumBuiltinExplorer, metaFormFields, builtinFields, False)
+                OrganizationHierachy.GetExplorerViewInformation(DatabaseProvider, explorerViewId, listColumns, grid1Columns, searchFields, onlyBuiltInFieldsPresent, explorerViewRowCount, metaFormFields, builtinFields, False)
             End If
 
             Dim metaFormFieldsCache As FieldExtractorCache
@@ -346,7 +346,7 @@ Namespace Model.Providers.Database
                     End If
                 End While
                 ' The async custom-property load is blocked on while the reader is still open.
-                If listColumns IsNot Nothing AndAlso listColumns.Count > 0 Then Call ContactCustomPropertiesRunAsync(contacts, listColumns, searchFields, primaryOnly, dateFormat, timeFormat, tableIdEnumBuiltinExplorer, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, metaFormFieldsCache).GetAwaiter().GetResult()
+                If listColumns IsNot Nothing AndAlso listColumns.Count > 0 Then Call ContactCustomPropertiesRunAsync(contacts, listColumns, searchFields, onlyBuiltInFieldsPresent, dateFormat, timeFormat, explorerViewRowCount, localOffsetHoursSummer, localOffsetHoursWinter, cultureName, metaFormFieldsCache).GetAwaiter().GetResult()
             Finally
                 If dr IsNot Nothing Then
                     dr.Close()

@@ -560,19 +560,19 @@ Namespace Model.Providers.Database
 
             ' These start as False and 0 before GetExplorerViewInformation receives them together
             ' with the column lists and CustomColumn.
-            Dim IsAdministrator As Boolean = False
+            Dim onlyBuiltInFieldsPresent As Boolean = False
             Dim CustomColumn As New Dictionary(Of String, BaseFieldType)
 
             Dim ColumnViewColumnsListForMainInfo As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)()
             Dim ColumnViewColumnsListForAdditionalInfo As New GartaNiaObjectList(Of GartaNia.Fundamentals.Model.Explorers.ExplorerColumnDescriptor)()
-            Dim LastEditedIndex As Integer = 0
+            Dim explorerViewRowCount As Integer = 0
             OrganizationHierachy.GetExplorerViewInformation(Me.DatabaseProvider,
                                                             explorerViewId,
                                                             ColumnViewColumnsListForMainInfo,
                                                             ColumnViewColumnsListForAdditionalInfo,
                                                             CustomColumn,
-                                                            IsAdministrator,
-                                                            LastEditedIndex,
+                                                            onlyBuiltInFieldsPresent,
+                                                            explorerViewRowCount,
                                                             Nothing,
                                                             Nothing,
                                                             False)
@@ -584,10 +584,10 @@ Namespace Model.Providers.Database
             Me.FillCustomColumnsProperties(ObjectData,
                                            ColumnViewColumnsListForMainInfo,
                                            CustomColumn,
-                                           IsAdministrator,
+                                           onlyBuiltInFieldsPresent,
                                            dateFormat,
                                            timeFormat,
-                                           LastEditedIndex,
+                                           explorerViewRowCount,
                                            localOffsetHoursSummer,
                                            localOffsetHoursWinter,
                                            cultureName,

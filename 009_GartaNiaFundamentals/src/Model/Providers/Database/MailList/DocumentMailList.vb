@@ -265,11 +265,11 @@ Namespace Model.Providers.Database.MailList
 
             Dim dr As DocumentMailListLoadBySearchArgs = Nothing
             Try
-                Dim explorerColumnsHasErrorInDatabase As Boolean = False
+                Dim onlyBuiltInFieldsPresent As Boolean = False
                 Dim dictionaryFieldNameToType As Dictionary(Of String, GartaNia.Fundamentals.Enums.Designer.BaseFieldType) = New Dictionary(Of String, GartaNia.Fundamentals.Enums.Designer.BaseFieldType)()
                 Dim explorerColumns As New GartaNiaObjectList(Of Model.Explorers.ExplorerColumnDescriptor)()
-                Dim explorerColumnsShowAsHistory As New GartaNiaObjectList(Of Model.Explorers.ExplorerColumnDescriptor)()
-                Dim organizationUnitLevels As Integer = 0
+                Dim sortingColumns As New GartaNiaObjectList(Of Model.Explorers.ExplorerColumnDescriptor)()
+                Dim explorerViewRowCount As Integer = 0
                 Dim fieldList As GartaNiaObjectList(Of Model.MetaForms.Field) = New GartaNiaObjectList(Of Model.MetaForms.Field)()
                 Dim builtInList As GartaNiaObjectList(Of Enums.Designer.BuiltInField) = Nothing
                 ' One cache is shared by all result items, so field lookups are reused across
@@ -283,7 +283,7 @@ Namespace Model.Providers.Database.MailList
                 ' This runs once, before the reader is opened, so the explorer view is looked up a
                 ' single time. The same column lists, type lookup and field lists then go to every
                 ' result item.
-                Global.GartaNia.Fundamentals.Model.Providers.Database.OrganizationHierachy.GetExplorerViewInformation(DatabaseProvider, explorerViewId, explorerColumns, explorerColumnsShowAsHistory, dictionaryFieldNameToType, explorerColumnsHasErrorInDatabase, organizationUnitLevels, fieldList, builtInList, True)
+                Global.GartaNia.Fundamentals.Model.Providers.Database.OrganizationHierachy.GetExplorerViewInformation(DatabaseProvider, explorerViewId, explorerColumns, sortingColumns, dictionaryFieldNameToType, onlyBuiltInFieldsPresent, explorerViewRowCount, fieldList, builtInList, True)
 
                 dr = New DocumentMailListLoadBySearchArgs(DocumentMailListLoadBySearchArgs_DR(dateFrom, dateTo, mailListTypeId))
                 ' Keyed by DocumentId because a document can come back on several rows, one per
@@ -334,10 +334,10 @@ Namespace Model.Providers.Database.MailList
                                                                                                 Nothing,
                                                                                                 explorerColumns,
                                                                                                 dictionaryFieldNameToType,
-                                                                                                explorerColumnsHasErrorInDatabase,
+                                                                                                onlyBuiltInFieldsPresent,
                                                                                                 dateFormat,
                                                                                                 timeFormat,
-                                                                                                organizationUnitLevels,
+                                                                                                explorerViewRowCount,
                                                                                                 localOffsetHoursSummer,
                                                                                                 localOffsetHoursWinter,
                                                                                                 cultureName,
@@ -350,11 +350,11 @@ Namespace Model.Providers.Database.MailList
                 Next
                 resultItems.SortingType = settingDropDownItem
 
-                ' A sort is applied only when the view has show-as-history columns. Otherwise
+                ' A sort is applied only when the view has sorting columns. Otherwise
                 ' items stay in the order the dictionary yields them, and SortingType is still set
                 ' above.
-                If explorerColumnsShowAsHistory IsNot Nothing AndAlso explorerColumnsShowAsHistory.Count > 0 Then
-                    resultItems.Sort(explorerColumnsShowAsHistory, False, "")
+                If sortingColumns IsNot Nothing AndAlso sortingColumns.Count > 0 Then
+                    resultItems.Sort(sortingColumns, False, "")
                 End If
             Finally
                 ' Same as in LoadByDocumentId: the connection is tied to the reader and is
