@@ -181,7 +181,7 @@ Namespace Model.Providers.WebService
             End If
 
             Dim responseString As String = ""
-            Dim useCpr As Boolean = False
+            Dim wasExecutedRetry As Boolean = False
             Try
                 responseJob = job
                 If LoggedUserUsed Then
@@ -236,12 +236,12 @@ Namespace Model.Providers.WebService
 
             Catch ex As ProtocolException
                 Track("ProtocolException = " + ex.ToString())
-                ParseServerExceptionAndRaiseEvent(responseString, ex, useCpr, job, request)
+                ParseServerExceptionAndRaiseEvent(responseString, ex, wasExecutedRetry, job, request)
                 Return responseString
             Catch ex As EndpointNotFoundException
                 Track(ex.ToString())
                 If IsExceptionUnableConnectToRemoteServer(ex) Then
-                    ParseServerExceptionAndRaiseEvent(responseString, ex, useCpr, job, request)
+                    ParseServerExceptionAndRaiseEvent(responseString, ex, wasExecutedRetry, job, request)
                     Return responseString
                 Else
                     ' Offline handling is identical for every transport error below: raise the
@@ -272,7 +272,7 @@ Namespace Model.Providers.WebService
             Catch ex As System.Net.Http.HttpRequestException
                 Track(ex.ToString())
                 If IsExceptionUnableConnectToRemoteServer(ex) Then
-                    ParseServerExceptionAndRaiseEvent(responseString, ex, useCpr, job, request)
+                    ParseServerExceptionAndRaiseEvent(responseString, ex, wasExecutedRetry, job, request)
                     Return responseString
                 Else
                     Dim offlineEventArgs As New WebServerOfflineEventArgs()
@@ -393,10 +393,10 @@ Namespace Model.Providers.WebService
                 End If
             End Try
 
-            ParseExceptionInResponse(responseString, useCpr, job, request)
-            ' If useCpr is True at this point, the raw response is returned. Tracing, caching and
+            ParseExceptionInResponse(responseString, wasExecutedRetry, job, request)
+            ' If wasExecutedRetry is True at this point, the raw response is returned. Tracing, caching and
             ' cache clearing are all skipped.
-            If useCpr Then
+            If wasExecutedRetry Then
                 Return responseString
             End If
 
