@@ -148,7 +148,7 @@ Namespace UserInterface.Forms
 
                 If nodeType = NodeType.FileShortcut Then
                     ' For shortcuts, the parent id of the currently selected item is passed to
-                    ' LocateNode as excludeFirstTroubleDescription. When nothing is selected, 0 is
+                    ' LocateNode as excludeFirstParentId. When nothing is selected, 0 is
                     ' passed.
                     Dim shortcutNode As NodeBase = SelectedItemToNode()
                     If shortcutNode IsNot Nothing Then
