@@ -187,7 +187,7 @@ Namespace Model.Alert
         ''' element, nothing is restored.
         ''' </summary>
         Friend Overrides Sub UnpackXml()
-            Dim xuxe As System.Xml.XmlElement
+            Dim currentXmlElement As System.Xml.XmlElement
             Dim xmlDoc As New Xml.XmlDocument
             Dim xRootElement As System.Xml.XmlElement
 
@@ -198,23 +198,23 @@ Namespace Model.Alert
 
             xRootElement = TryCast(xmlDoc.SelectSingleNode("object"), System.Xml.XmlElement)
             If xRootElement IsNot Nothing AndAlso xRootElement.HasChildNodes AndAlso xRootElement.ChildNodes.Count > 0 Then
-                xuxe = TryCast(xRootElement.ChildNodes(CInt(0)), System.Xml.XmlElement)
+                currentXmlElement = TryCast(xRootElement.ChildNodes(CInt(0)), System.Xml.XmlElement)
             Else
-                xuxe = TryCast(xmlDoc.SelectSingleNode("/*"), System.Xml.XmlElement)
+                currentXmlElement = TryCast(xmlDoc.SelectSingleNode("/*"), System.Xml.XmlElement)
             End If
 
-            If xuxe IsNot Nothing Then
-                If xuxe.HasAttribute("alertMessageBody") Then
-                    _AlertMessageBody = SerializableObject.GetString(xuxe, "alertMessageBody")
+            If currentXmlElement IsNot Nothing Then
+                If currentXmlElement.HasAttribute("alertMessageBody") Then
+                    _AlertMessageBody = SerializableObject.GetString(currentXmlElement, "alertMessageBody")
                 End If
-                If xuxe.HasAttribute("alertMessage") Then
-                    _AlertMessage = SerializableObject.GetString(xuxe, "alertMessage")
+                If currentXmlElement.HasAttribute("alertMessage") Then
+                    _AlertMessage = SerializableObject.GetString(currentXmlElement, "alertMessage")
                 End If
-                If xuxe.HasAttribute("image") Then
-                    _Image = CType(SerializableObject.GetInteger(xuxe, "image"), Images)
+                If currentXmlElement.HasAttribute("image") Then
+                    _Image = CType(SerializableObject.GetInteger(currentXmlElement, "image"), Images)
                 End If
-                If xuxe.HasAttribute("isFolowTypeLocate") Then
-                    _IsFolowTypeLocate = SerializableObject.GetBoolean(xuxe, "isFolowTypeLocate")
+                If currentXmlElement.HasAttribute("isFolowTypeLocate") Then
+                    _IsFolowTypeLocate = SerializableObject.GetBoolean(currentXmlElement, "isFolowTypeLocate")
                 End If
             End If
         End Sub

@@ -86,7 +86,7 @@ Namespace Model.Alert
         End Sub
 
         Friend Overrides Sub UnpackXml()
-            Dim xuxe As System.Xml.XmlElement
+            Dim currentXmlElement As System.Xml.XmlElement
             Dim xmlDoc As New Xml.XmlDocument
             Dim xRootElement As System.Xml.XmlElement
 
@@ -95,16 +95,16 @@ Namespace Model.Alert
 
             xRootElement = TryCast(xmlDoc.SelectSingleNode("object"), XmlElement)
             If xRootElement IsNot Nothing AndAlso xRootElement.HasChildNodes AndAlso xRootElement.ChildNodes.Count > 0 Then
-                xuxe = TryCast(xRootElement.ChildNodes(CInt(0)), XmlElement)
+                currentXmlElement = TryCast(xRootElement.ChildNodes(CInt(0)), XmlElement)
             Else
-                xuxe = TryCast(xmlDoc.SelectSingleNode("/*"), XmlElement)
+                currentXmlElement = TryCast(xmlDoc.SelectSingleNode("/*"), XmlElement)
             End If
 
-            If xuxe IsNot Nothing Then
+            If currentXmlElement IsNot Nothing Then
                 Dim xChildNode As Xml.XmlNode
                 ' Every child node is read as an entry and must carry a Name attribute. Names are
                 ' added after any already in the list.
-                For Each xChildNode In xuxe.ChildNodes
+                For Each xChildNode In currentXmlElement.ChildNodes
                     Me.DocumentsList.Add(xChildNode.Attributes("Name").Value)
                 Next
             End If
