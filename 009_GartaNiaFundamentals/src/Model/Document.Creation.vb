@@ -51,7 +51,7 @@ Namespace Model
             document.Extension = document.Extension
             document.Type = Enums.DocumentType.Native
             document.TemplateId = 0
-            document.CheckOutToId = CLng(0)
+            document.CheckOutToId = 0
             document.Number = ""
             ' New native documents always go to the default document store, whatever store the
             ' caller set.

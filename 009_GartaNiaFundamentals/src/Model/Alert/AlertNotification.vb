@@ -198,7 +198,7 @@ Namespace Model.Alert
 
             xRootElement = TryCast(xmlDoc.SelectSingleNode("object"), System.Xml.XmlElement)
             If xRootElement IsNot Nothing AndAlso xRootElement.HasChildNodes AndAlso xRootElement.ChildNodes.Count > 0 Then
-                currentXmlElement = TryCast(xRootElement.ChildNodes(CInt(0)), System.Xml.XmlElement)
+                currentXmlElement = TryCast(xRootElement.ChildNodes(0), System.Xml.XmlElement)
             Else
                 currentXmlElement = TryCast(xmlDoc.SelectSingleNode("/*"), System.Xml.XmlElement)
             End If

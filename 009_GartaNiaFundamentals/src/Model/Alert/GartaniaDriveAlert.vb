@@ -95,7 +95,7 @@ Namespace Model.Alert
 
             xRootElement = TryCast(xmlDoc.SelectSingleNode("object"), XmlElement)
             If xRootElement IsNot Nothing AndAlso xRootElement.HasChildNodes AndAlso xRootElement.ChildNodes.Count > 0 Then
-                currentXmlElement = TryCast(xRootElement.ChildNodes(CInt(0)), XmlElement)
+                currentXmlElement = TryCast(xRootElement.ChildNodes(0), XmlElement)
             Else
                 currentXmlElement = TryCast(xmlDoc.SelectSingleNode("/*"), XmlElement)
             End If

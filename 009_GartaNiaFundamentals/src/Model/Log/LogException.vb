@@ -782,7 +782,7 @@ Namespace Model.Log
 
 #End Region
 
-        Public Const DEBUG_UNKNOWN_WI As Integer = CInt(271828182) 'Recently the 10 fisrt symbols of Napier's constant (e)
+        Public Const DEBUG_UNKNOWN_WI As Integer = 271828182 'Recently the 10 fisrt symbols of Napier's constant (e)
         Private Const WORD_PROG_COM_ID As String = "Word.Application"
         Public Const IP_ADDRESS_FOR_LOG_ALWAYS As String = "192.168.2.142"
 
