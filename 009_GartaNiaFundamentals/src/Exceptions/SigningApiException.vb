@@ -14,7 +14,7 @@ Public Class SigningApiException
 			Dim errorTypeToReturn As Model.Signing.SigningApiErrorType = Model.Signing.SigningApiErrorType.UnknownError
 			' Message is only parsed while ErrorCodeType is still 999, the default unless a
 			' constructor sets it. Any other code gives UnknownError.
-			If Me.ErrorCodeType = 999 _
+			If Me.ErrorCodeType = SigningEnums.ErrorCodeType.UnknownException _
 			AndAlso String.IsNullOrEmpty(Me.Message) = False Then
 
 				' Checks run in order and the first match wins. A message with both a socket error
@@ -37,11 +37,7 @@ Public Class SigningApiException
 		End Get
 	End Property
 
-	''' <summary>
-	''' 999 and the -1 defaults below are cast in directly, so they need not be defined enum
-	''' members.
-	''' </summary>
-	Private _ErrorCodeType As SigningEnums.ErrorCodeType = CType(999, SigningEnums.ErrorCodeType)
+	Private _ErrorCodeType As SigningEnums.ErrorCodeType = SigningEnums.ErrorCodeType.UnknownException
 	Public Property ErrorCodeType() As SigningEnums.ErrorCodeType
 		Get
 			Return _ErrorCodeType
@@ -51,7 +47,7 @@ Public Class SigningApiException
 		End Set
 	End Property
 
-	Private _EnvelopeStatus As SigningEnums.EnvelopeStatus = CType(-1, SigningEnums.EnvelopeStatus)
+	Private _EnvelopeStatus As SigningEnums.EnvelopeStatus = SigningEnums.EnvelopeStatus.Unknown
 	Public Property EnvelopeStatus() As SigningEnums.EnvelopeStatus
 		Get
 			Return _EnvelopeStatus
@@ -61,7 +57,7 @@ Public Class SigningApiException
 		End Set
 	End Property
 
-	Private _EnvelopeSubStatus As SigningEnums.EnvelopeSubStatus = CType(-1, SigningEnums.EnvelopeSubStatus)
+	Private _EnvelopeSubStatus As SigningEnums.EnvelopeSubStatus = SigningEnums.EnvelopeSubStatus.Unknown
 	Public Property EnvelopeSubStatus() As SigningEnums.EnvelopeSubStatus
 		Get
 			Return _EnvelopeSubStatus

@@ -116,9 +116,9 @@ Namespace Model.Agenda
     ''' </summary>
     Public ReadOnly Property MemberThumbnail() As Image
       Get
-        If (TableId = 9) Then
+        If (TableId = Enums.TableId.User) Then
           If (_LinkedImage Is Nothing) Then
-            _LinkedImage = LinkedPicture.GetThumbImage(Provider, 9, RecordId)
+            _LinkedImage = LinkedPicture.GetThumbImage(Provider, Enums.TableId.User, RecordId)
             Return _LinkedImage
           Else
             Return _LinkedImage

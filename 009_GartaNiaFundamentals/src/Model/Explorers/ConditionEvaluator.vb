@@ -434,7 +434,7 @@ Namespace Model.Explorers
         End Function
 
         Private Function NeedUseIdValue(ByVal fieldName As String, ByVal type As Enums.Designer.BaseFieldType) As Boolean
-            If type = 12 Then
+            If type = Enums.Designer.BaseFieldType.BuiltInField Then
                 'FIELDS SELECT
                 Dim EnumField As Enums.Designer.BuiltInField = Model.MetaForms.Field.GetBuiltInFieldEnumValueFromString(fieldName)
                 Dim EnumMicrosoftOfficeProperty As MicrosoftOfficeProperty.GartaniaBuiltInField = Converting.BuilInFieldToMsPropertyField(EnumField)
@@ -447,14 +447,14 @@ Namespace Model.Explorers
                 End Select
                 Return False
             End If
-            If (type = 5 OrElse type = 3) Then
+            If (type = Enums.Designer.BaseFieldType.ComboBox OrElse type = Enums.Designer.BaseFieldType.RadioButton) Then
                 Return True
             End If
             Return False
         End Function
 
         Private Function GetSearchColumnFieldType(ByVal fieldName As String, ByVal type As Enums.Designer.BaseFieldType) As Enums.Designer.BaseFieldType
-            If type = 12 Then
+            If type = Enums.Designer.BaseFieldType.BuiltInField Then
                 'FIELDS SELECT
                 type = Converting.ConvertToBaseFieldType(Converting.BuilInFieldToMsPropertyField(Model.MetaForms.Field.GetBuiltInFieldEnumValueFromString(fieldName)))
                 Return type
@@ -463,7 +463,7 @@ Namespace Model.Explorers
         End Function
 
         Private Function FixSearchColumnFieldName(ByVal fieldName As String, ByVal type As Enums.Designer.BaseFieldType) As String
-            If type = 12 Then
+            If type = Enums.Designer.BaseFieldType.BuiltInField Then
                 'FIELDS SELECT
                 Dim EnumField As Enums.Designer.BuiltInField = Model.MetaForms.Field.GetBuiltInFieldEnumValueFromString(fieldName)
                 Dim EnumMicrosoftOfficeProperty As MicrosoftOfficeProperty.GartaniaBuiltInField = Converting.BuilInFieldToMsPropertyField(EnumField)
@@ -619,7 +619,7 @@ Namespace Model.Explorers
         ''' </summary>
         Private Function GetSystemValueObject(ByVal enumItem As Model.MicrosoftOfficeProperty.GartaniaBuiltInField, ByVal stringValue As String) As Object
             Dim BaseFieldType As BaseFieldType = Converting.ConvertToBaseFieldType(enumItem)
-            If (BaseFieldType = 12) Then
+            If (BaseFieldType = Enums.Designer.BaseFieldType.BuiltInField) Then
                 'FIELDS SELECT
                 BaseFieldType = 0
             End If
