@@ -190,8 +190,7 @@ Namespace Functions
             End If
 
             Dim regEx As New Regex("(?<!\\)\\(?!\\)")
-            Dim result As String = regEx.Replace(pathToNode.Trim, dividerPathElements).Replace("\\", "\")
-            Return result
+            Return regEx.Replace(pathToNode.Trim, dividerPathElements).Replace("\\", "\")
         End Function
         Public Shared Function PermissionString(ByVal userNames As String, ByVal userGroups As String) As String
             If userNames Is Nothing Then
@@ -762,8 +761,7 @@ Namespace Functions
             Dim responseParts As String() = {mainPartOfResponce, additionalInfo}
             ' The separator must match the one in SplitFromResponce. Additional info that itself
             ' contains the separator is split into further parts, and those are ignored there.
-            Dim response As String = String.Join("#^!!!^#", responseParts)
-            Return response
+            Return String.Join("#^!!!^#", responseParts)
         End Function
     End Class
 End Namespace

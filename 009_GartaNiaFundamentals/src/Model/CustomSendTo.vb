@@ -49,8 +49,7 @@ Public Class CustomSendTo
     ''' </summary>
     Public Shared Function Create(provider As Provider) As CustomSendTo
         If provider Is Nothing Then Throw New ArgumentNullException("provider")
-        Dim item = New CustomSendTo(provider)
-        Return item
+        Return New CustomSendTo(provider)
     End Function
 
 #End Region
@@ -242,8 +241,7 @@ Public Class CustomSendTo
     ''' </summary>
     Public Shared Function ParseTargetName(provider As Provider, saveAsName As String, gartaniaObject As GartaNiaObject) As String
         If provider Is Nothing Then Throw New ArgumentException("provider")
-        Dim tagText = saveAsName
-        Return ReplaceTagsWithCustomDataValues(provider, tagText, gartaniaObject)
+        Return ReplaceTagsWithCustomDataValues(provider, saveAsName, gartaniaObject)
     End Function
 
 #End Region

@@ -1360,8 +1360,7 @@ Public Class DocumentVersion
             System.IO.Directory.CreateDirectory(previewDirectory)
         End If
 
-      Dim fullName As String = System.IO.Path.Combine(previewDirectory, document.Title.FixFileName(True) & MajorVersion & "." & MinorVersion & ".pdf")
-      Return fullName
+      Return System.IO.Path.Combine(previewDirectory, document.Title.FixFileName(True) & MajorVersion & "." & MinorVersion & ".pdf")
    End Function
 
    ''' <summary>

@@ -219,8 +219,7 @@ Namespace Model
         ''' </summary>
         Public Overloads Function Clone() As FileStatusPropertyFileStatus
 
-            Dim returnObject As FileStatusPropertyFileStatus = DirectCast(MyBase.Clone(), FileStatusPropertyFileStatus)
-            Return returnObject
+            Return DirectCast(MyBase.Clone(), FileStatusPropertyFileStatus)
 
         End Function
 

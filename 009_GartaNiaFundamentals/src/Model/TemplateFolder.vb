@@ -27,8 +27,7 @@ Public Class TemplateFolder
         Public Property Description As String
 
         Public Shared Function Create(provider As Provider) As TemplateFolder
-            Dim templateFolder = New TemplateFolder(provider)
-            Return templateFolder
+            Return New TemplateFolder(provider)
         End Function
 
         ''' <summary>

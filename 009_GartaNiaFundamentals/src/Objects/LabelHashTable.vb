@@ -192,8 +192,7 @@ Partial Public Class LabelHashTable
 			If Not [Alias].StartsWith("&NO_ALIAS_") Then
 				Return [Alias]
 			Else
-				Dim labelWithoutAlias As String = [Alias].Substring("&NO_ALIAS_".Length())
-				Return labelWithoutAlias
+				Return [Alias].Substring("&NO_ALIAS_".Length())
 			End If
 		End If
 	End Function

@@ -46,8 +46,7 @@ Namespace WebServiceClient
             }
             ' ConfigureAwait(False) keeps the continuation off the caller's context, so the
             ' blocking ValidateCustom wrapper does not deadlock on a single-threaded context.
-            Dim result = Await SendJsonPostRequestAsync(Of ValidateCustomRequest, String)(serviceMethodPath, request, False, "token", Nothing).ConfigureAwait(False)
-            Return result
+            Return Await SendJsonPostRequestAsync(Of ValidateCustomRequest, String)(serviceMethodPath, request, False, "token", Nothing).ConfigureAwait(False)
         End Function
     End Class
 End Namespace

@@ -231,8 +231,7 @@ Namespace Model.AddressBook
 				Throw New ArgumentNullException("provider")
 			End If
 
-			Dim value As Boolean = provider.Country.InUse(countryId)
-			Return value
+			Return provider.Country.InUse(countryId)
 
 		End Function
 
@@ -266,8 +265,7 @@ Namespace Model.AddressBook
 				Throw New ArgumentNullException("provider")
 			End If
 
-			Dim value As Country = provider.Country.LoadById(countryId)
-			Return value
+			Return provider.Country.LoadById(countryId)
 
 		End Function
 
@@ -277,8 +275,7 @@ Namespace Model.AddressBook
 				Throw New ArgumentNullException("provider")
 			End If
 
-			Dim value As GartaNiaObjectList(Of Country) = provider.Country.LoadAll(loadAliases)
-			Return value
+			Return provider.Country.LoadAll(loadAliases)
 
 		End Function
 
@@ -288,8 +285,7 @@ Namespace Model.AddressBook
 				Throw New ArgumentNullException("provider")
 			End If
 
-			Dim value As Boolean = provider.Country.CheckName(countryId, name)
-			Return value
+			Return provider.Country.CheckName(countryId, name)
 
 		End Function
 

@@ -116,8 +116,7 @@ Namespace Model.AddressBook
 
 		Public Overloads Function Clone() As CountryAlias
 
-			Dim copy = DirectCast(MyBase.Clone(), CountryAlias)
-			Return copy
+			Return DirectCast(MyBase.Clone(), CountryAlias)
 
 		End Function
 
@@ -151,8 +150,7 @@ Namespace Model.AddressBook
 			' returns Nothing without a lookup, and Country.Aliases turns that into an empty list.
 			If (countryId <= 0) Then Return Nothing
 
-			Dim value As GartaNiaObjectList(Of CountryAlias) = provider.CountryAlias.LoadByCountryId(countryId)
-			Return value
+			Return provider.CountryAlias.LoadByCountryId(countryId)
 
 		End Function
 

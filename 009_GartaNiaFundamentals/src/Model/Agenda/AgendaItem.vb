@@ -718,8 +718,7 @@ Namespace Model.Agenda
 
 			If provider Is Nothing Then Throw New ArgumentNullException("provider")
 
-			Dim newAgendaItemId As Integer = provider.AgendaItem.CopyToAdditionalCommittee(agendaItem, newCommitteeId)
-			Return newAgendaItemId
+			Return provider.AgendaItem.CopyToAdditionalCommittee(agendaItem, newCommitteeId)
 
 		End Function
 

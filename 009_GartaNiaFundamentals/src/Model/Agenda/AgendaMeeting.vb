@@ -28,8 +28,7 @@ Namespace Model.Agenda
       If provider Is Nothing Then
         Throw New ArgumentNullException("provider")
       End If
-      Dim version = New AgendaMeeting(provider)
-      Return version
+      Return New AgendaMeeting(provider)
     End Function
 #End Region
 

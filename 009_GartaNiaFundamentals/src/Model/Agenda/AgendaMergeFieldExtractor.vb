@@ -617,8 +617,7 @@ Public Class AgendaMergeFieldExtractor
 		End If
 		' The year comes from the local start time and is formatted without culture, for example
 		' "2024".
-		Dim meetingYear As String = meeting.StartLocalTime.Year.ToString()
-		Return meetingYear
+		Return meeting.StartLocalTime.Year.ToString()
 	End Function
 	''' <summary>
 	''' The closed value is the end time formatted with the hours format, and it is empty until an

@@ -39,8 +39,7 @@ Public Class DocumentFlowActionsEntry
     Public ReadOnly Property TableId_Image As Enums.Images
         Get
             ' Derived from TableId on every read, not stored.
-            Dim returnValue As Enums.Images = GetDefaultImageByTableId(Me.TableId)
-            Return returnValue
+            Return GetDefaultImageByTableId(Me.TableId)
         End Get
     End Property
     ''' <summary>

@@ -295,8 +295,7 @@ Public Class ExplorerCellFormattingRule
 	''' instead. DirectCast throws if the base clone is not of this type.
 	''' </summary>
 	Public Shadows Function Clone() As ExplorerCellFormattingRule
-		Dim clonedExplorerCellFormattingRule As ExplorerCellFormattingRule = DirectCast(MyBase.Clone, ExplorerCellFormattingRule)
-		Return clonedExplorerCellFormattingRule
+		Return DirectCast(MyBase.Clone, ExplorerCellFormattingRule)
 	End Function
 #End Region
 

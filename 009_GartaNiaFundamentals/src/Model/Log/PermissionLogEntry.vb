@@ -287,8 +287,7 @@ Namespace Model.Log
 		''' </summary>
 		Public ReadOnly Property TableId_Image() As Images
 			Get
-				Dim result As Images = GetDefaultImageByTableId(Me.TableId)
-				Return result
+				Return GetDefaultImageByTableId(Me.TableId)
 			End Get
 		End Property
 

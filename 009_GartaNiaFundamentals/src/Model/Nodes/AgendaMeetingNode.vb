@@ -19,8 +19,7 @@ Namespace Model.Nodes
 
         Public Overloads Shared Function Create(provider As Model.Provider) As AgendaMeetingNode
             If provider Is Nothing Then Throw New ArgumentNullException("provider")
-            Dim newAgendaNode = New AgendaMeetingNode(provider)
-            Return newAgendaNode
+            Return New AgendaMeetingNode(provider)
         End Function
 
         ''' <summary>

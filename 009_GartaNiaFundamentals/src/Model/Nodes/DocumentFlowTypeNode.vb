@@ -44,8 +44,7 @@ Namespace Model.Nodes
         ''' Writes only the base attributes, since this type adds none.
         ''' </summary>
         Public Overrides Function ToXml(ByVal parentElement As XmlElement) As XmlElement
-            Dim element As XmlElement = MyBase.ToXml(parentElement)
-            Return element
+            Return MyBase.ToXml(parentElement)
         End Function
 #End Region
 

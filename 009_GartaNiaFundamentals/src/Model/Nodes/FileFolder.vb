@@ -419,8 +419,7 @@ Namespace Model.Nodes
             ' Loads the folder children of the given parent for the destination-selection tree.
             ' The argument list matches FileTypeNode.LoadTreeLevel except for the node type and
             ' the tree type.
-            Dim list As GartaNiaObjectList(Of NodeBase) = provider.NodeBase.LoadTreeLevel(parentId, parentType, NodeType.FileFolder, TreeType.DestinationSelection, 0, 0, Nothing, False, "", -2, 0, Nothing, 0, True, True, False, False, "", False, False, False)
-            Return list
+            Return provider.NodeBase.LoadTreeLevel(parentId, parentType, NodeType.FileFolder, TreeType.DestinationSelection, 0, 0, Nothing, False, "", -2, 0, Nothing, 0, True, True, False, False, "", False, False, False)
         End Function
 
         ''' <summary>

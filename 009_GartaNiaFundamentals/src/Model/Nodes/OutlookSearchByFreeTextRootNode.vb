@@ -35,8 +35,7 @@ Public Class OutlookSearchByFreeTextRootNode
 		If (provider Is Nothing) Then
 			Throw New ArgumentNullException("provider")
 		End If
-		Dim result As OutlookSearchByFreeTextRootNode = New OutlookSearchByFreeTextRootNode(provider)
-		Return result
+		Return New OutlookSearchByFreeTextRootNode(provider)
 	End Function
 
 
@@ -60,16 +59,14 @@ Public Class OutlookSearchByFreeTextRootNode
 
 		' The current culture name is passed through, so each caller searches with its own
 		' thread's culture.
-		Dim documents = (New Model.HierachyItems.Organization.Document(provider)).PerformSearch(searchQuery, System.Globalization.CultureInfo.CurrentCulture.Name)
-		Return documents
+		Return (New Model.HierachyItems.Organization.Document(provider)).PerformSearch(searchQuery, System.Globalization.CultureInfo.CurrentCulture.Name)
 	End Function
 
 	Public Shared Function SearchByFreeTextForAB(ByVal provider As Provider, searchFor As String) As GartaNiaObjectList(Of Model.AddressBook.Contact)
 		' The arguments are positional, so a change in the parameter order of Contact.SimpleSearch
 		' silently shifts these values. The current culture's date and time patterns and the
 		' summer and winter offsets are also passed in.
-		Dim contacts As GartaNiaObjectList(Of Model.AddressBook.Contact) = Model.AddressBook.Contact.SimpleSearch(provider, searchFor, String.Empty, 0, 0, 0, 0, 0, -1, Model.AddressBook.Contact.SearchSource.All, 1, TableId.Person, False, 0, True, True, True, True, AB_ExplorerViewType.NotSet, False, False, 0, System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern, System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortTimePattern, Global.GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.GetLocalOffsetHoursSummer, Global.GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.GetLocalOffsetHoursWinter, System.Globalization.CultureInfo.CurrentCulture.Name, String.Empty, False, Model.AddressBook.Contact.SearchStrongTableIdFilter.None, False)
-		Return contacts
+		Return Model.AddressBook.Contact.SimpleSearch(provider, searchFor, String.Empty, 0, 0, 0, 0, 0, -1, Model.AddressBook.Contact.SearchSource.All, 1, TableId.Person, False, 0, True, True, True, True, AB_ExplorerViewType.NotSet, False, False, 0, System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern, System.Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortTimePattern, Global.GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.GetLocalOffsetHoursSummer, Global.GartaNia.Workflow.ActivitiesV1.UITypeEditors.Common.GartaNiaDate.GetLocalOffsetHoursWinter, System.Globalization.CultureInfo.CurrentCulture.Name, String.Empty, False, Model.AddressBook.Contact.SearchStrongTableIdFilter.None, False)
 	End Function
 
 	' ******************************************************************************

@@ -33,8 +33,7 @@ Public Class OutlookSearchByNumberRootNode
 		If (provider Is Nothing) Then
 			Throw New ArgumentNullException("provider")
 		End If
-		Dim result As OutlookSearchByNumberRootNode = New OutlookSearchByNumberRootNode(provider)
-		Return result
+		Return New OutlookSearchByNumberRootNode(provider)
 	End Function
 
 	''' <summary>

@@ -29,8 +29,7 @@ Public Class PhoneTypeNode
 		If (provider Is Nothing) Then
 			Throw New ArgumentNullException("provider")
 		End If
-		Dim result As PhoneTypeNode = New PhoneTypeNode(provider)
-		Return result
+		Return New PhoneTypeNode(provider)
 	End Function
 #End Region
 

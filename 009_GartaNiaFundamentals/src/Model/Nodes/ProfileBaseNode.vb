@@ -20,8 +20,7 @@ Public Class ProfileBaseNode
 		If (provider Is Nothing) Then
 			Throw New ArgumentNullException("provider")
 		End If
-		Dim result As ProfileBaseNode = New ProfileBaseNode(provider)
-		Return result
+		Return New ProfileBaseNode(provider)
 	End Function
 
 	''' <summary>

@@ -19,8 +19,7 @@ Public Class Root
 		If (provider Is Nothing) Then
 			Throw New ArgumentNullException("provider")
 		End If
-		Dim result As Root = New Root(provider)
-		Return result
+		Return New Root(provider)
 	End Function
 	''' <summary>
 	''' Dont call manually, only via Create

@@ -25,8 +25,7 @@ Public Class SearchCriteriaNode
 		If (provider Is Nothing) Then
 			Throw New ArgumentNullException("provider")
 		End If
-		Dim result As SearchCriteriaNode = New SearchCriteriaNode(provider)
-		Return result
+		Return New SearchCriteriaNode(provider)
 	End Function
 
 	''' <summary>

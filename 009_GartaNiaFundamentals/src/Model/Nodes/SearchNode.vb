@@ -33,8 +33,7 @@ Public Class SearchNode
 		If (provider Is Nothing) Then
 			Throw New ArgumentNullException("provider")
 		End If
-		Dim result As SearchNode = New SearchNode(provider)
-		Return result
+		Return New SearchNode(provider)
 	End Function
 
 	''' <summary>

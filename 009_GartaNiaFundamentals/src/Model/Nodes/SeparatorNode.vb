@@ -34,8 +34,7 @@ Public Class SeparatorNode
 		If (provider Is Nothing) Then
 			Throw New ArgumentNullException("provider")
 		End If
-		Dim result As SeparatorNode = New SeparatorNode(provider)
-		Return result
+		Return New SeparatorNode(provider)
 	End Function
 
 #End Region

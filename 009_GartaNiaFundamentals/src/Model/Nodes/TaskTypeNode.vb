@@ -26,8 +26,7 @@ Public Class TaskTypeNode
 		If (provider Is Nothing) Then
 			Throw New ArgumentNullException("provider")
 		End If
-		Dim result As TaskTypeNode = New TaskTypeNode(provider)
-		Return result
+		Return New TaskTypeNode(provider)
 	End Function
 
 	''' <summary>

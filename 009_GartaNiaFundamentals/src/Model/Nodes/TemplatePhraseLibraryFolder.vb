@@ -31,8 +31,7 @@ Public Class TemplatePhraseLibraryFolder
 		If (provider Is Nothing) Then
 			Throw New ArgumentNullException("provider")
 		End If
-		Dim result As TemplatePhraseLibraryFolder = New TemplatePhraseLibraryFolder(provider)
-		Return result
+		Return New TemplatePhraseLibraryFolder(provider)
 	End Function
 
 

@@ -33,8 +33,7 @@ Public Class TemplateQuickSearch
 		If (provider Is Nothing) Then
 			Throw New ArgumentNullException("provider")
 		End If
-		Dim result As TemplateQuickSearch = New TemplateQuickSearch(provider)
-		Return result
+		Return New TemplateQuickSearch(provider)
 	End Function
 
 #End Region

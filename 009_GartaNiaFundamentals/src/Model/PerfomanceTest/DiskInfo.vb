@@ -100,8 +100,7 @@ Namespace Model.PerfomanceTest
             Else
                 name = name.ToUpper.Trim(New Char() {" "c, "\"c})
 
-                Dim isCorrect = Not String.IsNullOrEmpty(name)
-                Return isCorrect
+                Return Not String.IsNullOrEmpty(name)
             End If
         End Function
 

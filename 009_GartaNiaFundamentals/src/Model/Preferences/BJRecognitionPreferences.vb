@@ -49,8 +49,7 @@ Namespace Model.Preferences
 		Public Shared Function Create(provider As Provider) As BJRecognitionPreferences
 			If (provider Is Nothing) Then Throw New ArgumentNullException("provider")
 
-			Dim preferences = New BJRecognitionPreferences(provider)
-			Return preferences
+			Return New BJRecognitionPreferences(provider)
 		End Function
 
 		Public Overrides Sub PackXml()
@@ -118,8 +117,7 @@ Namespace Model.Preferences
 		Public Shared Function LoadBJRecognitionPreferences(provider As Provider) As BJRecognitionPreferences
 			If (provider Is Nothing) Then Throw New ArgumentNullException("provider")
 
-			Dim bjRecognitionPreferences = provider.UserPreferences.LoadBJRecognitionPreferences()
-			Return bjRecognitionPreferences
+			Return provider.UserPreferences.LoadBJRecognitionPreferences()
 		End Function
 
 		Public Function Clone() As BJRecognitionPreferences

@@ -256,8 +256,7 @@ Namespace Model.Preferences
 		Public Shared Function Create(provider As Provider) As DigitalPostSearchPreferences
 			If (provider Is Nothing) Then Throw New ArgumentNullException("provider")
 
-			Dim preferences = New DigitalPostSearchPreferences(provider)
-			Return preferences
+			Return New DigitalPostSearchPreferences(provider)
 		End Function
 
 		Public Shared Function LoadByUserId(provider As Provider, userId As Integer) As DigitalPostSearchPreferences

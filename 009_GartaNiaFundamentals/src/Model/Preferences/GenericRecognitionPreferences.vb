@@ -39,8 +39,7 @@ Namespace Model.Preferences
 		Public Shared Function Create(provider As Provider) As GenericRecognitionPreferences
 			If (provider Is Nothing) Then Throw New ArgumentNullException("provider")
 
-			Dim preferences = New GenericRecognitionPreferences(provider)
-			Return preferences
+			Return New GenericRecognitionPreferences(provider)
 		End Function
 
 		Public Overrides Sub PackXml()
@@ -91,8 +90,7 @@ Namespace Model.Preferences
 		Public Shared Function LoadGenericRecognitionPreferences(provider As Provider) As GenericRecognitionPreferences
 			If (provider Is Nothing) Then Throw New ArgumentNullException("provider")
 
-			Dim genericRecognitionPreferences = provider.UserPreferences.LoadGenericRecognitionPreferences()
-			Return genericRecognitionPreferences
+			Return provider.UserPreferences.LoadGenericRecognitionPreferences()
 		End Function
 
 		Public Function Clone() As GenericRecognitionPreferences

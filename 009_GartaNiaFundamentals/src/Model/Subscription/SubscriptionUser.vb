@@ -91,8 +91,7 @@ Namespace Model.Subscription
         ''' SubscriptionId before Save.
         ''' </summary>
         Public Shared Function Create(provider As GartaNia.Fundamentals.Model.Provider) As SubscriptionUser
-            Dim subscriptionUser = New SubscriptionUser(provider)
-            Return subscriptionUser
+            Return New SubscriptionUser(provider)
         End Function
 
 #Region "Serialising to XML"

@@ -287,8 +287,7 @@ Namespace Model.WFForm
             If formDataId = 0 Then Return False
             If provider Is Nothing Then Throw New ArgumentNullException("provider")
             If formDataId <= 0 Then Throw New ArgumentOutOfRangeException("formDataId", formDataId, "The parameter has the value of 0 or below")
-            Dim objectInUse As Boolean = False
-            Return objectInUse
+            Return False
         End Function
 
         Public Shared Function CheckName(provider As Provider, formDataId As Integer, parentId As Integer, parentType As NodeType, name As String) As Boolean

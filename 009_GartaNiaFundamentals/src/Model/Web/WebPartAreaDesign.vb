@@ -556,8 +556,7 @@ Namespace Model.Web
 
             ' Returns markup, not the element. Callers re-parse it, for example through
             ' ImportFromXml.
-            Dim result As String = webPartAreaDesignElement.OuterXml
-            Return result
+            Return webPartAreaDesignElement.OuterXml
 
         End Function
 

@@ -38,8 +38,7 @@ Namespace Model.Web
       ' flag is set and a type default is returned. The other *WithDefault readers follow the same
       ' pattern.
       Try
-        Dim value As String = GetString(currentElement, attributeName)
-        Return value
+        Return GetString(currentElement, attributeName)
       Catch ex As Exception
         SerializationInfo.AppendLine(ex.Message)
         SerializationProblemExist = True
@@ -52,8 +51,7 @@ Namespace Model.Web
         Return GetInteger(currentElement, attributeName)
       End If
       Try
-        Dim value As Integer = GetInteger(currentElement, attributeName)
-        Return value
+        Return GetInteger(currentElement, attributeName)
       Catch ex As Exception
         SerializationInfo.AppendLine(ex.Message)
         SerializationProblemExist = True
@@ -67,8 +65,7 @@ Namespace Model.Web
     ''' </summary>
     Public Function GetIntegerOrDefault(ByVal currentElement As XmlElement, ByVal attributeName As String) As Integer
       Try
-        Dim value As Integer = GetInteger(currentElement, attributeName)
-        Return value
+        Return GetInteger(currentElement, attributeName)
       Catch ex As Exception
         SerializationInfo.AppendLine(ex.Message)
         SerializationProblemExist = True
@@ -81,8 +78,7 @@ Namespace Model.Web
         Return GetLong(currentElement, attributeName)
       End If
       Try
-        Dim value As Long = GetLong(currentElement, attributeName)
-        Return value
+        Return GetLong(currentElement, attributeName)
       Catch ex As Exception
         SerializationInfo.AppendLine(ex.Message)
         SerializationProblemExist = True
@@ -95,8 +91,7 @@ Namespace Model.Web
         Return GetBoolean(currentElement, attributeName)
       End If
       Try
-        Dim value As Boolean = GetBoolean(currentElement, attributeName)
-        Return value
+        Return GetBoolean(currentElement, attributeName)
       Catch ex As Exception
         SerializationInfo.AppendLine(ex.Message)
         SerializationProblemExist = True
@@ -110,8 +105,7 @@ Namespace Model.Web
         Return GetDouble(currentElement, attributeName)
       End If
       Try
-        Dim value As Double = GetDouble(currentElement, attributeName)
-        Return value
+        Return GetDouble(currentElement, attributeName)
       Catch ex As Exception
         SerializationInfo.AppendLine(ex.Message)
         SerializationProblemExist = True
@@ -124,8 +118,7 @@ Namespace Model.Web
         Return GetDate(currentElement, attributeName)
       End If
       Try
-        Dim value As Date = GetDate(currentElement, attributeName)
-        Return value
+        Return GetDate(currentElement, attributeName)
       Catch ex As Exception
         SerializationInfo.AppendLine(ex.Message)
         SerializationProblemExist = True
@@ -139,8 +132,7 @@ Namespace Model.Web
         Return GetGuid(currentElement, attributeName)
       End If
       Try
-        Dim value As Guid = GetGuid(currentElement, attributeName)
-        Return value
+        Return GetGuid(currentElement, attributeName)
       Catch ex As Exception
         SerializationInfo.AppendLine(ex.Message)
         SerializationProblemExist = True

@@ -479,32 +479,28 @@ Namespace Model.HierachyItems.Organization
       If provider Is Nothing Then
         Throw New ArgumentNullException("provider")
       End If
-      Dim entities As GartaNiaObjectList(Of HierarchyItem) = provider.OrganizationHierachy.LoadAgendaAttachmentsByParent(agendaItemId)
-      Return entities
+      Return provider.OrganizationHierachy.LoadAgendaAttachmentsByParent(agendaItemId)
     End Function
 
     Public Shared Function LoadDailyMailAttachmentsByParent(provider As Provider, parentId As Int32, parentType As NodeType, isParentJournalized As Boolean) As GartaNiaObjectList(Of HierarchyItem)
       If provider Is Nothing Then
         Throw New ArgumentNullException("provider")
       End If
-      Dim entities As GartaNiaObjectList(Of HierarchyItem) = provider.OrganizationHierachy.LoadDailyMailAttachmentsByParent(parentId, parentType, isParentJournalized)
-      Return entities
+      Return provider.OrganizationHierachy.LoadDailyMailAttachmentsByParent(parentId, parentType, isParentJournalized)
     End Function
 
     Public Shared Function LoadTemplatesByTitle(provider As Provider, searchFor As String) As GartaNiaObjectList(Of HierarchyItem)
       If provider Is Nothing Then
         Throw New ArgumentNullException("provider")
       End If
-      Dim entities As GartaNiaObjectList(Of HierarchyItem) = provider.OrganizationHierachy.LoadTemplatesByTitle(searchFor)
-      Return entities
+      Return provider.OrganizationHierachy.LoadTemplatesByTitle(searchFor)
     End Function
 
     Public Shared Function LoadTemplatesByTitleAndRoot(provider As Provider, searchFor As String, rootId As Int32) As GartaNiaObjectList(Of HierarchyItem)
       If provider Is Nothing Then
         Throw New ArgumentNullException("provider")
       End If
-      Dim entities As GartaNiaObjectList(Of HierarchyItem) = provider.OrganizationHierachy.LoadTemplatesByTitleAndRoot(searchFor, rootId)
-      Return entities
+      Return provider.OrganizationHierachy.LoadTemplatesByTitleAndRoot(searchFor, rootId)
     End Function
 
     Public Shared Function LoadDocumentsByParent(provider As Provider, parentId As Int32, parentType As NodeType) As GartaNiaObjectList(Of HierarchyItem)
@@ -534,8 +530,7 @@ Namespace Model.HierachyItems.Organization
       If provider Is Nothing Then
         Throw New ArgumentNullException("provider")
       End If
-      Dim entities As GartaNiaObjectList(Of HierarchyItem) = provider.OrganizationHierachy.LoadAttachmentsByParents(parentIds, parentTypes, explorerViewId)
-      Return entities
+      Return provider.OrganizationHierachy.LoadAttachmentsByParents(parentIds, parentTypes, explorerViewId)
     End Function
 
     Public Shared Function LoadDocumentsByMailListTypeId(provider As Provider, mailListTypeId As Int32, dateFrom As Date, dateTo As Date) As GartaNiaObjectList(Of HierarchyItem)
@@ -549,8 +544,7 @@ Namespace Model.HierachyItems.Organization
       If provider Is Nothing Then
         Throw New ArgumentNullException("provider")
       End If
-      Dim entity As OrganizationalUnit = provider.OrganizationHierachy.LoadOrganizationRoot
-      Return entity
+      Return provider.OrganizationHierachy.LoadOrganizationRoot
     End Function
 
     Public Shared Function LoadById(provider As Provider, Id As Integer, type As NodeType, localOffsetHoursSummer As Int32, localOffsetHoursWinter As Int32,
@@ -600,16 +594,14 @@ Namespace Model.HierachyItems.Organization
       If provider Is Nothing Then
         Throw New ArgumentNullException("provider")
       End If
-      Dim entities As GartaNiaObjectList(Of OrganizationItem) = provider.OrganizationHierachy.LoadByIdList(idList, type, searchResultViewId, localOffsetHoursSummer, localOffsetHoursWinter, dateFormat, timeFormat, cultureName)
-      Return entities
+      Return provider.OrganizationHierachy.LoadByIdList(idList, type, searchResultViewId, localOffsetHoursSummer, localOffsetHoursWinter, dateFormat, timeFormat, cultureName)
     End Function
 
     Public Shared Function LoadFilesByContactAccount(provider As Provider, account As String) As GartaNiaObjectList(Of HierarchyItem)
       If provider Is Nothing Then
         Throw New ArgumentNullException("provider")
       End If
-      Dim entities As GartaNiaObjectList(Of HierarchyItem) = provider.OrganizationHierachy.LoadFilesByContactAccount(account)
-      Return entities
+      Return provider.OrganizationHierachy.LoadFilesByContactAccount(account)
     End Function
 
     Public Shared Function LoadHierarchyItemsForContact(provider As Provider, contactId As Int32, partIdForFiles As Int32, partIdForDocuments As Int32, explorerViewId As Int32, dateFormat As String,
@@ -617,8 +609,7 @@ Namespace Model.HierachyItems.Organization
       If provider Is Nothing Then
         Throw New ArgumentNullException("provider")
       End If
-      Dim entities As GartaNiaObjectList(Of HierarchyItem) = provider.OrganizationHierachy.LoadHierarchyItemsForContact(contactId, partIdForFiles, partIdForDocuments, explorerViewId, dateFormat, timeFormat, localOffsetHoursSummer, localOffsetHoursWinter, tableId, cultureName)
-      Return entities
+      Return provider.OrganizationHierachy.LoadHierarchyItemsForContact(contactId, partIdForFiles, partIdForDocuments, explorerViewId, dateFormat, timeFormat, localOffsetHoursSummer, localOffsetHoursWinter, tableId, cultureName)
     End Function
 
     Public Shared Sub SaveName(provider As Provider, itemId As Int32, itemType As NodeType, newName As String)
@@ -770,8 +761,7 @@ Namespace Model.HierachyItems.Organization
       If provider Is Nothing Then
         Throw New ArgumentNullException("provider")
       End If
-      Dim result As String = provider.OrganizationHierachy.ApplyProperties(id, tableId, applyPropertiesAction)
-      Return result
+      Return provider.OrganizationHierachy.ApplyProperties(id, tableId, applyPropertiesAction)
     End Function
 
     Public Overrides Function ToXml(parentElement As XmlElement) As XmlElement
@@ -1228,8 +1218,7 @@ Namespace Model.HierachyItems.Organization
     Protected Shared Function FromUserFriendlyXmlVersion1_0(ByVal provider As Provider, ByVal currentElement As System.Xml.XmlElement) As HierarchyItem
       ' Version 1.0 uses the same layout as FromXml, matching ToUserFriendlyXmlVersion1_0, so the
       ' two round-trip.
-      Dim resultItem As HierarchyItem = FromXml(provider, currentElement)
-      Return resultItem
+      Return FromXml(provider, currentElement)
     End Function
 
 #End Region ' Methods
