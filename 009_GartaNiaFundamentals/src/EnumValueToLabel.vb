@@ -2285,7 +2285,7 @@ Public Class EnumValueToLabel
     ''' The explicit -1 case and Case Else both give an empty text.
     ''' </summary>
     Public Shared Function EnumValueToString(ByVal enumValue As SigningEnums.SignerRole) As String
-        Select Case CType(enumValue, SigningEnums.SignerRole)
+        Select Case enumValue
             Case SigningEnums.SignerRole.Signer
                 Return Label.GetLabel("@sign_asigner")
             Case SigningEnums.SignerRole.Approver
