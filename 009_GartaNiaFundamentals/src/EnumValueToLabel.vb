@@ -2294,7 +2294,7 @@ Public Class EnumValueToLabel
                 Return Label.GetLabel("@SignPrepareForSignForm_FinalCopy")
             Case SigningEnums.SignerRole.DistributionList
                 Return Label.GetLabel("@SelectSignerForm_DistributionList")
-            Case CType(-1, SigningEnums.SignerRole)
+            Case SigningEnums.SignerRole.Undefined
                 Return ""
             Case Else
                 Return String.Empty

@@ -46,7 +46,7 @@ Namespace Model.Alert
         ''' Starts at -1 rather than the enum's zero value, so an unset status is kept apart from
         ''' member 0 and packs as -1.
         ''' </summary>
-        Private _EnvelopeStatus As EnvelopeStatus = -1
+        Private _EnvelopeStatus As EnvelopeStatus = EnvelopeStatus.Unknown
         Public Property EnvelopeStatus As EnvelopeStatus
             Get
                 Return _EnvelopeStatus
@@ -56,7 +56,7 @@ Namespace Model.Alert
             End Set
         End Property
 
-        Private _EnvelopeSubStatus As EnvelopeSubStatus = -1
+        Private _EnvelopeSubStatus As EnvelopeSubStatus = EnvelopeSubStatus.Unknown
         Public Property EnvelopeSubStatus As EnvelopeSubStatus
             Get
                 Return _EnvelopeSubStatus

@@ -23,8 +23,8 @@ Namespace Model.Alert
     ''' 164 is the default for both images. PackXml leaves out an image attribute that still holds
     ''' it, and UnpackXml keeps the current value when the attribute is absent.
     ''' </summary>
-    Private _Image As Images = 164
-    Private _RightImage As Images = 164
+    Private _Image As Images = Images.GartaNia
+    Private _RightImage As Images = Images.GartaNia
 
 #End Region
 
@@ -56,8 +56,8 @@ Namespace Model.Alert
       'Add attributes
       If Not String.IsNullOrEmpty(_AlertMessageBody) Then SetAttribute(currentXmlElement, "alertMessageBody", _AlertMessageBody)
       If Not String.IsNullOrEmpty(_AlertMessage) Then SetAttribute(currentXmlElement, "alertMessage", _AlertMessage)
-      If _Image <> 164 Then SetAttribute(currentXmlElement, "image", CInt(_Image))
-      If _RightImage <> 164 Then SetAttribute(currentXmlElement, "rightImage", CInt(_RightImage))
+      If _Image <> Images.GartaNia Then SetAttribute(currentXmlElement, "image", CInt(_Image))
+      If _RightImage <> Images.GartaNia Then SetAttribute(currentXmlElement, "rightImage", CInt(_RightImage))
 
       Me.CustomData = currentXmlDocument.OuterXml
     End Sub

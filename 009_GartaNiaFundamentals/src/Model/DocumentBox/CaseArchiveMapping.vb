@@ -29,7 +29,7 @@ Public Class CaseArchiveMapping
 
     Public Property CustomFieldIsUsed As Boolean = False
 
-    Public Property CustomFieldType As Enums.Designer.BaseFieldType = CType(-1, Enums.Designer.BaseFieldType)
+    Public Property CustomFieldType As Enums.Designer.BaseFieldType = Enums.Designer.BaseFieldType.Unknown
 
     Public Property CustomFieldName As String = ""
 
@@ -63,7 +63,7 @@ Public Class CaseArchiveMapping
         End If
 
         ' -1 is the unset marker that the property default uses.
-        If Me.CustomFieldType <> CType(-1, Enums.Designer.BaseFieldType) Then
+        If Me.CustomFieldType <> Enums.Designer.BaseFieldType.Unknown Then
             Me.SetAttribute(currentElement, "cFT", CInt(Me.CustomFieldType))
         End If
 

@@ -184,14 +184,14 @@ Namespace Model.HotKeys
         ''' administrator entry gives 0.
         ''' </summary>
         Public Shared Function GetSettingKeys(ByVal hotKeyEditedItemKey As HotKeyEditedItemKey) As Keys
-            If hotKeyEditedItemKey = HotKeyEditedItemKey.UnknownKey Then Return CType(0, Keys)
+            If hotKeyEditedItemKey = HotKeyEditedItemKey.UnknownKey Then Return Keys.None
 
             If SettingHotKeysDict IsNot Nothing Then
                 If SettingHotKeysDict.ContainsKey(hotKeyEditedItemKey) Then
                     Return SettingHotKeysDict(hotKeyEditedItemKey)
                 End If
             End If
-            Return CType(0, Keys)
+            Return Keys.None
         End Function
 
         Public Shared ReadOnly Property PreferencesHotKeysDict As Dictionary(Of HotKeyEditedItemKey, Keys)
@@ -212,7 +212,7 @@ Namespace Model.HotKeys
                     Return PreferencesHotKeysDict(hotKeyEditedItemKey)
                 End If
             End If
-            Return CType(0, Keys)
+            Return Keys.None
         End Function
 
         Public Shared Function GetUserPreferencesKeys(ByVal hotKeyEditedItemKey As HotKeyEditedItemKey) As Keys
@@ -264,11 +264,11 @@ Namespace Model.HotKeys
         ''' <remarks></remarks>
         <Obsolete("JD 55557: Method GetListActionsByKeyEventArgs is obsolete", False)>
         Public Shared Function GetListActionsByKeyEventArgs(ByVal keyDataInt As Integer) As List(Of HotKeyAction)
-            Dim keyArg As Keys = CType(0, Keys)
+            Dim keyArg As Keys = Keys.None
             Dim ResultList As New List(Of HotKeyAction)
             keyArg = CType(keyDataInt, Keys)
 
-            If (keyArg <> CType(0, Keys)) AndAlso
+            If (keyArg <> Keys.None) AndAlso
                 ShortCutActionListDict IsNot Nothing Then
 
                 ' One key combination can hold several item keys with the same action (the same
@@ -297,11 +297,11 @@ Namespace Model.HotKeys
         ''' itself, not a copy, so changes a caller makes to it change the map.
         ''' </summary>
         Public Shared Function GetListActionsByKeyEventArgsNew(ByVal keyDataInt As Integer) As List(Of HotKeyEditedItemKey)
-            Dim keyArg As Keys = CType(0, Keys)
+            Dim keyArg As Keys = Keys.None
             keyArg = CType(keyDataInt, Keys)
             Dim emptyList As List(Of HotKeyEditedItemKey)
 
-            If (keyArg <> CType(0, Keys)) AndAlso
+            If (keyArg <> Keys.None) AndAlso
                 ShortCutActionListDict IsNot Nothing AndAlso
                 ShortCutActionListDict.ContainsKey(keyArg) Then
                 Return ShortCutActionListDict(keyArg)
@@ -320,7 +320,7 @@ Namespace Model.HotKeys
         ''' <remarks></remarks>
         Public Shared Function GetListActionsByKeyEventArgsNew(ByVal shortCutArg As Keys) As List(Of HotKeyEditedItemKey)
 
-            If (shortCutArg <> CType(0, Keys)) AndAlso
+            If (shortCutArg <> Keys.None) AndAlso
                 ShortCutActionListDict IsNot Nothing AndAlso
                 ShortCutActionListDict.ContainsKey(shortCutArg) Then
                 Return ShortCutActionListDict(shortCutArg)
@@ -348,7 +348,7 @@ Namespace Model.HotKeys
             ' preferences nor settings added any item key with that action. Unknown (0) and
             ' members marked Obsolete are skipped. Actions whose default is 0 get no entry.
             For Each action As HotKeyAction In CType([Enum].GetValues(GetType(HotKeyAction)), HotKeyAction())
-                If action <> CType(0, HotKeyAction) Then
+                If action <> HotKeyAction.Unknown Then
                     Dim itemObsolete As ObsoleteAttribute = Nothing
                     If Not AttributeMethods.TryGetAttribute(Of ObsoleteAttribute, HotKeyAction)(itemObsolete, action) Then
                         ' The match is by action alone. Once one user or administrator item key
@@ -356,7 +356,7 @@ Namespace Model.HotKeys
                         ' even under a different key combination.
                         If AddedHotKeyEditedItemKeyListContainsAction(provider, hotKeyActionAddedList, action) = False Then
                             Dim defaultKeys As Keys = GetDefaultKeyData(action)
-                            If defaultKeys <> CType(0, Keys) Then
+                            If defaultKeys <> Keys.None Then
                                 ' Defaults are always added as the single-object item key for the
                                 ' action, never with a record id.
                                 Dim editedItemKey As HotKeyEditedItemKey = HotKeyEditedItemKey.GetItemForNotMultipleAction(action)
@@ -390,13 +390,13 @@ Namespace Model.HotKeys
             ' are skipped below.
             If hotKeyEditedItemKeyShortCutDict Is Nothing OrElse hotKeyEditedItemKeyShortCutDict.Count = 0 Then Exit Sub
             For Each editedItemKey As HotKeyEditedItemKey In hotKeyEditedItemKeyShortCutDict.Keys
-                If editedItemKey.Action <> CType(0, HotKeyAction) Then
+                If editedItemKey.Action <> HotKeyAction.Unknown Then
                     ' This is the check that gives user preferences priority. It compares whole
                     ' item keys (action, node type and record id), so an administrator entry for
                     ' the same action on a different record is still added.
                     If addedHotKeyEditedItemKeyList.Contains(editedItemKey) = False Then
                         Dim shortCutKey As Keys = hotKeyEditedItemKeyShortCutDict(editedItemKey)
-                        If shortCutKey <> CType(0, Keys) Then
+                        If shortCutKey <> Keys.None Then
                             HotKeyEditedItemKeyListCheckOrAdd(provider, shortCutKey, editedItemKey, addedHotKeyEditedItemKeyList)
                         End If
                     End If
@@ -412,7 +412,7 @@ Namespace Model.HotKeys
                                                                            ByVal addedHotKeyEditedItemKeyList As List(Of HotKeyEditedItemKey),
                                                                            ByVal checkedAction As HotKeyAction) As Boolean
             If addedHotKeyEditedItemKeyList Is Nothing OrElse addedHotKeyEditedItemKeyList.Count = 0 Then Return False
-            If checkedAction = CType(0, HotKeyAction) Then Return False
+            If checkedAction = HotKeyAction.Unknown Then Return False
 
             For Each editedItemKey As HotKeyEditedItemKey In addedHotKeyEditedItemKeyList
                 If editedItemKey.Action = checkedAction Then Return True
@@ -557,7 +557,7 @@ Namespace Model.HotKeys
                     Else
                         Dim hotKeys As New List(Of Keys)()
                         hotKeys.AddRange(Short_Cut_list.ConvertAll(Of Keys)(Function(sc As ShortCut) CType(sc, Keys)))
-                        Dim defaultItemKeyValuePair = New KeyValuePair(Of HotKeyAction, Keys)(HotKeyAction.Unknown, CType(0, Keys))
+                        Dim defaultItemKeyValuePair = New KeyValuePair(Of HotKeyAction, Keys)(HotKeyAction.Unknown, Keys.None)
                         For Each currentKeys As Keys In hotKeys
                             If (_DefaultHotKeysDict.ContainsKey(currentKeys) = False) Then
                                 ' When several actions share a default, a read-only action wins.
@@ -571,7 +571,7 @@ Namespace Model.HotKeys
                                 Dim selectedKey As Keys
                                 If hotKeyActionItem.Key <> HotKeyAction.Unknown Then
                                     selectedKey = defaultHotKeyAction(hotKeyActionItem.Key)
-                                    If (selectedKey <> CType(0, Keys)) Then
+                                    If (selectedKey <> Keys.None) Then
                                         _DefaultHotKeysDict.Add(selectedKey, HotKey.Image(hotKeyActionItem.Key))
                                         Continue For
                                     End If
@@ -584,7 +584,7 @@ Namespace Model.HotKeys
                                             ).DefaultIfEmpty(defaultItemKeyValuePair).FirstOrDefault()
                                 If hotKeyActionItem.Key <> HotKeyAction.Unknown Then
                                     selectedKey = defaultHotKeyAction(hotKeyActionItem.Key)
-                                    If (selectedKey <> CType(0, Keys)) Then
+                                    If (selectedKey <> Keys.None) Then
                                         _DefaultHotKeysDict.Add(selectedKey, HotKey.Image(hotKeyActionItem.Key))
                                         Continue For
                                     End If
@@ -869,7 +869,7 @@ Namespace Model.HotKeys
         Public Shared Function GetShortCut(ByVal action As HotKeyAction) As Keys
             Dim editedItemKey As HotKeyEditedItemKey = ConvertActionToHotKeyEditedItemKey(action)
 
-            If editedItemKey = HotKeyEditedItemKey.UnknownKey Then Return CType(0, Keys)
+            If editedItemKey = HotKeyEditedItemKey.UnknownKey Then Return Keys.None
             If PreferencesHotKeysDict IsNot Nothing AndAlso PreferencesHotKeysDict.ContainsKey(editedItemKey) Then
                 Return PreferencesHotKeysDict(editedItemKey)
             ElseIf SettingHotKeysDict IsNot Nothing AndAlso SettingHotKeysDict.ContainsKey(editedItemKey) Then
@@ -886,7 +886,7 @@ Namespace Model.HotKeys
         ''' </summary>
         Public Shared Function GetShortCut(ByVal hotKeyEditedItemKey As HotKeyEditedItemKey) As Keys
 
-            If hotKeyEditedItemKey = HotKeyEditedItemKey.UnknownKey Then Return CType(0, Keys)
+            If hotKeyEditedItemKey = HotKeyEditedItemKey.UnknownKey Then Return Keys.None
             If PreferencesHotKeysDict IsNot Nothing AndAlso PreferencesHotKeysDict.ContainsKey(hotKeyEditedItemKey) Then
                 Return PreferencesHotKeysDict(hotKeyEditedItemKey)
             ElseIf SettingHotKeysDict IsNot Nothing AndAlso SettingHotKeysDict.ContainsKey(hotKeyEditedItemKey) Then
@@ -903,7 +903,7 @@ Namespace Model.HotKeys
         ''' and multiple-object actions give UnknownKey.
         ''' </summary>
         Private Shared Function ConvertActionToHotKeyEditedItemKey(ByVal action As HotKeyAction) As HotKeyEditedItemKey
-            If action = CType(0, HotKeyAction) Then Return HotKeyEditedItemKey.UnknownKey
+            If action = HotKeyAction.Unknown Then Return HotKeyEditedItemKey.UnknownKey
             If MultipleObject(action) Then
                 Return HotKeyEditedItemKey.UnknownKey
             Else
