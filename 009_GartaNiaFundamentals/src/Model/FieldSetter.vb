@@ -54,7 +54,7 @@ Namespace Model
 
             Dim flist As GartaNiaObjectList(Of MetaForms.Field) = MetaForms.Field.LoadByNameList(provider, fieldValues.FieldName, Nothing)
 
-            If CBool(flist IsNot Nothing And flist.Count > 0) Then
+            If flist IsNot Nothing And flist.Count > 0 Then
                 f1 = flist(0)
                 For i As Integer = 0 To f1.Values.Count - 1
                     If f1.Values(i).cpe = System.Convert.ToInt32(fieldValues.FieldValue) Then
@@ -219,7 +219,7 @@ Namespace Model
             Dim flag As Boolean = False
             ' Walk backwards so RemoveAt does not shift the items still to be checked.
             For i As Integer = partList.Count - 1 To 0 Step -1
-                If CBool(partList(i).FormFieldId = field.FieldId) Then
+                If partList(i).FormFieldId = field.FieldId Then
                     partList.RemoveAt(i)
                     flag = True
                 End If
@@ -231,12 +231,12 @@ Namespace Model
             ' A placeholder element is written to custom data only when no part for this field was
             ' removed. It is empty, or "0" for File fields. When parts were replaced, the custom
             ' data is left as it is.
-            If CBool(flag = False) Then
+            If flag = False Then
                 Dim oXmlDoc As New System.Xml.XmlDocument
                 Dim newXmlDocumentMetadataNode As System.Xml.XmlElement = oXmlDoc.CreateElement("customdata")
                 oXmlDoc.AppendChild(newXmlDocumentMetadataNode)
                 Dim newGartaNiaMetaDataNode As System.Xml.XmlElement = oXmlDoc.CreateElement(fieldValues.FieldName.ToLower)
-                If CBool(field.Type = BaseFieldType.File) Then
+                If field.Type = BaseFieldType.File Then
                     newGartaNiaMetaDataNode.InnerText = "0"
                 End If
                 newXmlDocumentMetadataNode.AppendChild(newGartaNiaMetaDataNode)
@@ -253,7 +253,7 @@ Namespace Model
         Private Function SetSystemFieldValue(provider As Provider, recordId As Integer, tableId As Enums.TableId, fieldValues As SomeTempClasses.MetaFieldValues, applicationName As String, sourceId As Integer, ByRef realCurrentObject As ICustomData) As Boolean
             If [Enum].IsDefined(GetType(MicrosoftOfficeProperty.GartaniaBuiltInField), fieldValues.FieldName) Then
                 Dim builtfield As MicrosoftOfficeProperty.GartaniaBuiltInField = [Enum].Parse(GetType(MicrosoftOfficeProperty.GartaniaBuiltInField), fieldValues.FieldName, True)
-                If CBool(builtfield = MicrosoftOfficeProperty.GartaniaBuiltInField.ConversationField) Then
+                If builtfield = MicrosoftOfficeProperty.GartaniaBuiltInField.ConversationField Then
                     SetConversationField(provider, fieldValues, applicationName, sourceId)
                 Else
                     Select Case tableId
@@ -280,7 +280,7 @@ Namespace Model
                                     Dim availableStatusList As GartaNiaObjectList(Of DocumentStatus) = DocumentStatus.LoadAvailableStatusList(provider, cd)
                                     Dim newStatus As Integer = CInt(fieldValues.FieldValue)
                                     Dim exist As Boolean = False
-                                    If CBool(availableStatusList IsNot Nothing AndAlso availableStatusList.Count > 0) Then
+                                    If availableStatusList IsNot Nothing AndAlso availableStatusList.Count > 0 Then
                                         For Each ds As DocumentStatus In availableStatusList
                                             If ds.DocumentStatusId = newStatus Then
                                                 exist = True
@@ -308,7 +308,7 @@ Namespace Model
                                 Case MicrosoftOfficeProperty.GartaniaBuiltInField.FileTypeId
                                     Dim cf As File = File.LoadById(provider, recordId, False, False, True, True, False, False)
                                     Dim ft As FileType = FileType.LoadById(provider, CInt(fieldValues.FieldValue))
-                                    If CBool(ft IsNot Nothing) Then
+                                    If ft IsNot Nothing Then
                                         If TypeOf (provider) Is Fundamentals.Model.Providers.Database.Provider Then
                                             DirectCast(provider.File, Fundamentals.Model.Providers.Database.File).ChangeFileTypeInternal(cf.TypeId, CInt(fieldValues.FieldValue), cf.Id, applicationName, sourceId, Nothing)
                                         Else
@@ -326,16 +326,16 @@ Namespace Model
 
                             End Select
                         Case Enums.TableId.Notification
-                            If CBool(builtfield = MicrosoftOfficeProperty.GartaniaBuiltInField.TaskAssignedTo) Then
+                            If builtfield = MicrosoftOfficeProperty.GartaniaBuiltInField.TaskAssignedTo Then
                                 Dim tNotif As Notification.TaskNotification = Notification.Notification.LoadById(provider, recordId, False, False, False)
-                                If CBool(fieldValues.IsValueSet AndAlso fieldValues.PickerDataList.Count > 0) Then
+                                If fieldValues.IsValueSet AndAlso fieldValues.PickerDataList.Count > 0 Then
                                     ' With several picker entries, the last one wins: entries for
                                     ' records 5 and 9 assign 9.
                                     tNotif.AssignedToId = fieldValues.PickerDataList(fieldValues.PickerDataList.Count - 1).RecordId
                                     tNotif.ApplicationName = applicationName
                                     tNotif.SourceId = sourceId
                                     tNotif.Save(True)
-                                ElseIf CBool(fieldValues.IsSetToClear) Then
+                                ElseIf fieldValues.IsSetToClear Then
                                     ' Clearing assigns 0 and saves without setting ApplicationName
                                     ' or SourceId.
                                     tNotif.AssignedToId = 0
@@ -363,7 +363,7 @@ Namespace Model
             Dim oldXmlCOnv As String = New Fundamentals.Model.FieldExtractor(provider, recordId, tableId, System.Globalization.CultureInfo.CurrentCulture.Name, True, True, Nothing).GetSystemFieldValue(Fundamentals.Model.MicrosoftOfficeProperty.GartaniaBuiltInField.ConversationField)
             ' If the stored XML cannot be read, the exception is swallowed. The history then keeps
             ' only the entries parsed before the failure, possibly none.
-            If CBool(Not String.IsNullOrEmpty(oldXmlCOnv)) Then
+            If Not String.IsNullOrEmpty(oldXmlCOnv) Then
                 Try
                     Dim xmlDoc As New System.Xml.XmlDocument
                     xmlDoc.LoadXml(oldXmlCOnv)
@@ -383,7 +383,7 @@ Namespace Model
             If user IsNot Nothing Then
                 ' User id -2 is shown as "Task runner". A missing user, or one without a name,
                 ' gives "Unknown User".
-                If CBool(user.UserId = -2) Then
+                If user.UserId = -2 Then
                     newConv.UserName = "Task runner"
                 ElseIf Not String.IsNullOrEmpty(user.UserName) Then
                     newConv.UserName = user.UserName
@@ -394,7 +394,7 @@ Namespace Model
                 newConv.UserName = "Unknown User"
             End If
             ' An empty value clears the whole history instead of adding an entry.
-            If CBool(String.IsNullOrEmpty(fieldValues.FieldValue)) Then
+            If String.IsNullOrEmpty(fieldValues.FieldValue) Then
                 convCollection.Clear()
             Else
                 newConv.Text = fieldValues.FieldValue
@@ -407,7 +407,7 @@ Namespace Model
             newMetFVale.FieldName = "conversation"
 
             Dim targetObject As ICustomData
-            If CBool(realCurrentObject IsNot Nothing) Then
+            If realCurrentObject IsNot Nothing Then
                 targetObject = realCurrentObject
 
             Else
@@ -415,7 +415,7 @@ Namespace Model
             End If
 
             Dim newObject As ICustomData = Document.Create(provider)
-            If CBool(targetObject IsNot Nothing) Then
+            If targetObject IsNot Nothing Then
                 If TypeOf (targetObject) Is Fundamentals.Interfaces.IAddigionalLogArgumentsSupport Then
                     DirectCast(targetObject, Fundamentals.Interfaces.IAddigionalLogArgumentsSupport).ApplicationName = applicationName
                     DirectCast(targetObject, Fundamentals.Interfaces.IAddigionalLogArgumentsSupport).SourceId = sourceId
@@ -450,7 +450,7 @@ Namespace Model
                     Dim user As Users.User = Users.User.LoadById(provider, provider.UserId, False, False)
                     If user IsNot Nothing Then
                         ' User id -2 is shown as "GartaNia", with the same fallbacks as above.
-                        If CBool(user.UserId = -2) Then
+                        If user.UserId = -2 Then
                             userName = "GartaNia"
                         ElseIf Not String.IsNullOrEmpty(user.UserName) Then
                             userName = user.UserName
@@ -656,7 +656,7 @@ Namespace Model
             ' Only the first call on an instance loads the record and takes the snapshots. Later
             ' calls add to the same in-memory object, so several fields can be set and then
             ' written by one Save.
-            If CBool(Me.CurrentObject Is Nothing) Then
+            If Me.CurrentObject Is Nothing Then
                 Me.CurrentObject = GartaNiaObject.LoadICustomDataObjectById(Me.DatabaseProvider, Me.RecordId, Me.TableId)
                 _CustomDataChanged = False
                 _PartsChanged = False
@@ -667,23 +667,23 @@ Namespace Model
                 InitialPartList = New GartaNiaObjectList(Of Part.Part)
                 Dim partList As GartaNiaObjectList(Of Part.Part) = Nothing
 
-                If CBool(TableId = TableId.Document) Then
+                If TableId = TableId.Document Then
                     partList = DirectCast(CurrentObject, Document).PartList
                 End If
-                If CBool(TableId = TableId.File) Then
+                If TableId = TableId.File Then
                     partList = DirectCast(CurrentObject, File).PartList
                 End If
-                If CBool(TableId = TableId.Person) Then
+                If TableId = TableId.Person Then
                     partList = DirectCast(CurrentObject, AddressBook.Person).PartList
                 End If
-                If CBool(TableId = TableId.Company) Then
+                If TableId = TableId.Company Then
                     partList = DirectCast(CurrentObject, AddressBook.Company).PartList
                 End If
-                If CBool(TableId = TableId.Notification) Then
+                If TableId = TableId.Notification Then
                     partList = DirectCast(CurrentObject, Notification.Notification).PartList
                 End If
 
-                If CBool(TableId = TableId.WFForm) Then
+                If TableId = TableId.WFForm Then
                     partList = DirectCast(CurrentObject, WFForm.FormData).PartList
                 End If
 
@@ -693,7 +693,7 @@ Namespace Model
 
             End If
             ' With neither flag set, the call only returns the current object.
-            If CBool(item.IsValueSet OrElse item.IsSetToClear) Then
+            If item.IsValueSet OrElse item.IsSetToClear Then
                 If item.BaseFieldType = BaseFieldType.SystemField Then
                     SetSystemFieldValue(item)
                 Else
@@ -727,22 +727,22 @@ Namespace Model
 
 
             Dim partList As GartaNiaObjectList(Of Part.Part) = Nothing
-            If CBool(Me.TableId = TableId.Document) Then
+            If Me.TableId = TableId.Document Then
                 partList = DirectCast(Me.CurrentObject, Document).PartList
             End If
-            If CBool(Me.TableId = TableId.File) Then
+            If Me.TableId = TableId.File Then
                 partList = DirectCast(Me.CurrentObject, File).PartList
             End If
-            If CBool(Me.TableId = TableId.Person) Then
+            If Me.TableId = TableId.Person Then
                 partList = DirectCast(Me.CurrentObject, AddressBook.Person).PartList
             End If
-            If CBool(Me.TableId = TableId.Company) Then
+            If Me.TableId = TableId.Company Then
                 partList = DirectCast(Me.CurrentObject, AddressBook.Company).PartList
             End If
-            If CBool(Me.TableId = TableId.Notification) Then
+            If Me.TableId = TableId.Notification Then
                 partList = DirectCast(Me.CurrentObject, Notification.Notification).PartList
             End If
-            If CBool(Me.TableId = TableId.WFForm) Then
+            If Me.TableId = TableId.WFForm Then
                 partList = DirectCast(Me.CurrentObject, WFForm.FormData).PartList
             End If
 
@@ -756,32 +756,32 @@ Namespace Model
             ' Without a save, it returns whether a type change happened, since ChangeDocumentType
             ' or ChangeFileType has already written that change. Table ids not listed below save
             ' nothing.
-            If CBool(_PartsChanged Or _ObjectChanged Or _CustomDataChanged) Then
-                If CBool(Me.TableId = TableId.Document) Then
+            If _PartsChanged Or _ObjectChanged Or _CustomDataChanged Then
+                If Me.TableId = TableId.Document Then
                     ' _PartsChanged tells the document and file saves whether to write parts. The
                     ' person, company, form and notification saves do not receive it.
                     DirectCast(Me.CurrentObject, Document).Save(_PartsChanged, False, False, False, False, False, True, True, False, False, Part.Part.CopyPartsFromDocumentToParentFile.NoCopy, False, userId, Enums.CallerSource.General)
                     Return True
                 End If
-                If CBool(Me.TableId = TableId.File) Then
+                If Me.TableId = TableId.File Then
                     DirectCast(Me.CurrentObject, File).Save(_PartsChanged, False, False, False, False, False, String.Empty, Enums.CallerSource.General)
                     Return True
                 End If
-                If CBool(Me.TableId = TableId.Person) Then
+                If Me.TableId = TableId.Person Then
                     DirectCast(Me.CurrentObject, AddressBook.Person).Save(False, True, String.Empty, userId, Enums.CallerSource.General)
                     Return True
                 End If
-                If CBool(Me.TableId = TableId.Company) Then
+                If Me.TableId = TableId.Company Then
                     DirectCast(Me.CurrentObject, AddressBook.Company).Save(False, True, String.Empty, userId, Enums.CallerSource.General)
                     Return True
                 End If
 
 
-                If CBool(Me.TableId = TableId.WFForm) Then
+                If Me.TableId = TableId.WFForm Then
                     DirectCast(Me.CurrentObject, WFForm.FormData).Save()
                     Return True
                 End If
-                If CBool(Me.TableId = TableId.Notification) Then
+                If Me.TableId = TableId.Notification Then
                     DirectCast(Me.CurrentObject, Notification.Notification).Save(False)
                     Return True
                 End If
@@ -810,7 +810,7 @@ Namespace Model
                     ' values are merged before the new value, so the value set here is applied
                     ' after them. Keys lose surrounding brackets and are lowercased: "[Amount]"
                     ' with value 5 gives <amount>5</amount>.
-                    If CBool(Me.DirtyFields IsNot Nothing AndAlso Me.DirtyFields.Count > 0) Then
+                    If Me.DirtyFields IsNot Nothing AndAlso Me.DirtyFields.Count > 0 Then
                         Dim tmp As ICustomData = Document.Create(DatabaseProvider)
                         Dim xmlDoc As New System.Xml.XmlDocument
                         Dim newXmlDocumentMetadataNode As System.Xml.XmlElement = xmlDoc.CreateElement("customdata")
@@ -828,56 +828,56 @@ Namespace Model
                         Case Enums.Designer.BaseFieldType.List
                             ' For most types a set value takes precedence: the clear branch runs
                             ' only when no value is set.
-                            If CBool(fieldValues.IsSetToClear AndAlso Not fieldValues.IsValueSet) Then
+                            If fieldValues.IsSetToClear AndAlso Not fieldValues.IsValueSet Then
                                 ClearValue(fieldValues, CurrentObject, newObject)
                             End If
-                            If CBool(fieldValues.IsValueSet) Then
+                            If fieldValues.IsValueSet Then
                                 SetComboboxValue(DatabaseProvider, fieldValues, CurrentObject, newObject)
                             End If
                         Case Enums.Designer.BaseFieldType.Double
-                            If CBool(fieldValues.IsSetToClear AndAlso Not fieldValues.IsValueSet) Then
+                            If fieldValues.IsSetToClear AndAlso Not fieldValues.IsValueSet Then
                                 ClearValue(fieldValues, CurrentObject, newObject)
                             End If
-                            If CBool(fieldValues.IsValueSet) Then
+                            If fieldValues.IsValueSet Then
                                 SetDoubleValue(fieldValues, CurrentObject, newObject)
                             End If
                         Case Enums.Designer.BaseFieldType.[Integer]
-                            If CBool(fieldValues.IsSetToClear AndAlso Not fieldValues.IsValueSet) Then
+                            If fieldValues.IsSetToClear AndAlso Not fieldValues.IsValueSet Then
                                 ' Integer and Money fields are cleared to "0" rather than to empty
                                 ' text. This also overwrites FieldValue on the caller's item.
                                 fieldValues.FieldValue = "0"
                                 SetIntegerValue(fieldValues, CurrentObject, newObject)
                             End If
-                            If CBool(fieldValues.IsValueSet) Then
+                            If fieldValues.IsValueSet Then
                                 SetIntegerValue(fieldValues, CurrentObject, newObject)
                             End If
                         Case Enums.Designer.BaseFieldType.Bit
-                            If CBool(fieldValues.IsSetToClear AndAlso Not fieldValues.IsValueSet) Then
+                            If fieldValues.IsSetToClear AndAlso Not fieldValues.IsValueSet Then
                                 ClearValue(fieldValues, CurrentObject, newObject)
                             End If
-                            If CBool(fieldValues.IsValueSet) Then
+                            If fieldValues.IsValueSet Then
                                 SetIntegerValue(fieldValues, CurrentObject, newObject)
                             End If
                         Case Enums.Designer.BaseFieldType.Money
-                            If CBool(fieldValues.IsSetToClear AndAlso Not fieldValues.IsValueSet) Then
+                            If fieldValues.IsSetToClear AndAlso Not fieldValues.IsValueSet Then
                                 fieldValues.FieldValue = "0"
                                 SetIntegerValue(fieldValues, CurrentObject, newObject)
                             End If
-                            If CBool(fieldValues.IsValueSet) Then
+                            If fieldValues.IsValueSet Then
                                 SetIntegerValue(fieldValues, CurrentObject, newObject)
                             End If
                         Case Enums.Designer.BaseFieldType.Percentage
-                            If CBool(fieldValues.IsSetToClear AndAlso Not fieldValues.IsValueSet) Then
+                            If fieldValues.IsSetToClear AndAlso Not fieldValues.IsValueSet Then
                                 ClearValue(fieldValues, CurrentObject, newObject)
                             End If
-                            If CBool(fieldValues.IsValueSet) Then
+                            If fieldValues.IsValueSet Then
                                 SetIntegerValue(fieldValues, CurrentObject, newObject)
                             End If
                         Case Enums.Designer.BaseFieldType.String, Enums.Designer.BaseFieldType.Text 'base type
-                            If CBool(fieldValues.IsSetToClear AndAlso Not fieldValues.IsValueSet) Then
+                            If fieldValues.IsSetToClear AndAlso Not fieldValues.IsValueSet Then
                                 ClearValue(fieldValues, CurrentObject, newObject)
                             End If
-                            If CBool(fieldValues.IsValueSet) Then
+                            If fieldValues.IsValueSet Then
                                 SetTextValue(fieldValues, CurrentObject, newObject)
                             End If
                         Case Enums.Designer.BaseFieldType.File, Enums.Designer.BaseFieldType.Picker, Enums.Designer.BaseFieldType.FormPicker 'base type
@@ -893,10 +893,10 @@ Namespace Model
                                     End If
                                     ' CheckPartExist skips re-adding when every picker entry
                                     ' already has a part for this field.
-                                    If CBool(fieldValues.IsValueSet AndAlso Not CheckPartExist(RecordId, CInt(TableId), field.FieldId, fieldValues, partList)) Then
+                                    If fieldValues.IsValueSet AndAlso Not CheckPartExist(RecordId, CInt(TableId), field.FieldId, fieldValues, partList) Then
                                         SetPickerValue(DatabaseProvider, RecordId, TableId, fieldValues, CurrentObject, newObject, field, partList)
                                     End If
-                                    _PartsChanged = _PartsChanged Or Not CBool(contact.PartList.ToXmlString = backupPartList)
+                                    _PartsChanged = _PartsChanged Or Not (contact.PartList.ToXmlString = backupPartList)
                                 Case TableId.Document
                                     Dim doc As Document = CType(CurrentObject, Document)
                                     partList = doc.PartList
@@ -904,11 +904,11 @@ Namespace Model
                                     If fieldValues.IsSetToClear Then
                                         DeleteMetaFieldPartsFromPartList(field.Name, partList)
                                     End If
-                                    If CBool(fieldValues.IsValueSet AndAlso Not CheckPartExist(RecordId, CInt(TableId), field.FieldId, fieldValues, partList)) Then
+                                    If fieldValues.IsValueSet AndAlso Not CheckPartExist(RecordId, CInt(TableId), field.FieldId, fieldValues, partList) Then
                                         SetPickerValue(DatabaseProvider, RecordId, TableId, fieldValues, CurrentObject, newObject, field, partList)
 
                                     End If
-                                    _PartsChanged = _PartsChanged Or Not CBool(doc.PartList.ToXmlString = backupPartList)
+                                    _PartsChanged = _PartsChanged Or Not (doc.PartList.ToXmlString = backupPartList)
                                 Case TableId.File
                                     Dim fil As File = CType(CurrentObject, File)
                                     partList = fil.PartList
@@ -916,10 +916,10 @@ Namespace Model
                                     If fieldValues.IsSetToClear Then
                                         DeleteMetaFieldPartsFromPartList(field.Name, partList)
                                     End If
-                                    If CBool(fieldValues.IsValueSet AndAlso Not CheckPartExist(RecordId, CInt(TableId), field.FieldId, fieldValues, partList)) Then
+                                    If fieldValues.IsValueSet AndAlso Not CheckPartExist(RecordId, CInt(TableId), field.FieldId, fieldValues, partList) Then
                                         SetPickerValue(DatabaseProvider, RecordId, TableId, fieldValues, CurrentObject, newObject, field, partList)
                                     End If
-                                    _PartsChanged = _PartsChanged Or Not CBool(fil.PartList.ToXmlString = backupPartList)
+                                    _PartsChanged = _PartsChanged Or Not (fil.PartList.ToXmlString = backupPartList)
                                 Case TableId.WFForm
                                     Dim formData As WFForm.FormData = CType(CurrentObject, WFForm.FormData)
                                     partList = formData.PartList
@@ -927,9 +927,9 @@ Namespace Model
                                     If fieldValues.IsSetToClear Then
                                         DeleteMetaFieldPartsFromPartList(field.Name, partList)
                                     End If
-                                    If CBool(fieldValues.IsValueSet AndAlso Not CheckPartExist(RecordId, CInt(TableId), field.FieldId, fieldValues, partList)) Then
+                                    If fieldValues.IsValueSet AndAlso Not CheckPartExist(RecordId, CInt(TableId), field.FieldId, fieldValues, partList) Then
                                         SetPickerValue(DatabaseProvider, RecordId, TableId, fieldValues, CurrentObject, newObject, field, partList)
-                                        _PartsChanged = _PartsChanged Or Not CBool(formData.PartList.ToXmlString = backupPartList)
+                                        _PartsChanged = _PartsChanged Or Not (formData.PartList.ToXmlString = backupPartList)
                                     End If
 
                                 Case TableId.Notification
@@ -942,33 +942,33 @@ Namespace Model
                                         End If
                                         If fieldValues.IsValueSet AndAlso Not CheckPartExist(RecordId, CInt(TableId), field.FieldId, fieldValues, partList) Then
                                             SetPickerValue(DatabaseProvider, RecordId, TableId, fieldValues, CurrentObject, newObject, field, partList)
-                                            _PartsChanged = _PartsChanged Or Not CBool(notify.PartList.ToXmlString = backupPartList)
+                                            _PartsChanged = _PartsChanged Or Not (notify.PartList.ToXmlString = backupPartList)
                                         End If
                                     End If
                                 Case Else
                                     Throw New NotImplementedException(String.Format("{0} system field is not supported under {1} type", field.Type.ToString, Me.TableId.ToString))
                             End Select
                         Case Enums.Designer.BaseFieldType.Link
-                            If CBool(fieldValues.IsSetToClear AndAlso Not fieldValues.IsValueSet) Then
+                            If fieldValues.IsSetToClear AndAlso Not fieldValues.IsValueSet Then
                                 DeleteMetaFielddefenitionFromCustomData(fieldValues, CurrentObject)
                             End If
-                            If CBool(fieldValues.IsValueSet) Then
+                            If fieldValues.IsValueSet Then
                                 SetLinkValue(fieldValues, CurrentObject, newObject)
                             End If
                         Case Enums.Designer.BaseFieldType.ItemSelector
                             ' ItemSelector clears even when a value is also set, then writes the
                             ' value.
-                            If CBool(fieldValues.IsSetToClear) Then
+                            If fieldValues.IsSetToClear Then
                                 ClearValue(fieldValues, CurrentObject, newObject)
                             End If
-                            If CBool(fieldValues.IsValueSet) Then
+                            If fieldValues.IsValueSet Then
                                 SetItemSelectorValue(fieldValues, CurrentObject, newObject)
                             End If
 
                     End Select
                     ' Puts the edited list back through IObjectWithParts for callers that asked
                     ' for values to be set on the original object.
-                    If CBool(_SetValueToOriginalObject) Then
+                    If _SetValueToOriginalObject Then
                         Select Case field.Type
                             Case BaseFieldType.File, BaseFieldType.Picker, BaseFieldType.FormPicker
                                 DirectCast(CurrentObject, Interfaces.IObjectWithParts).PartList = partList
@@ -984,7 +984,7 @@ Namespace Model
             If [Enum].IsDefined(GetType(MicrosoftOfficeProperty.GartaniaBuiltInField), fieldValues.FieldName) Then
                 Dim builtfield As MicrosoftOfficeProperty.GartaniaBuiltInField = [Enum].Parse(GetType(MicrosoftOfficeProperty.GartaniaBuiltInField), fieldValues.FieldName, True)
 
-                If CBool(builtfield = MicrosoftOfficeProperty.GartaniaBuiltInField.ConversationField) Then
+                If builtfield = MicrosoftOfficeProperty.GartaniaBuiltInField.ConversationField Then
                     SetConversationField(DatabaseProvider, fieldValues, "", Nothing)
                 Else
                     Select Case TableId
@@ -995,7 +995,7 @@ Namespace Model
                                     Dim availableStatusList As GartaNiaObjectList(Of DocumentStatus) = DocumentStatus.LoadAvailableStatusList(DatabaseProvider, currentDocumentObject)
                                     Dim newStatus As Integer = CInt(fieldValues.FieldValue)
                                     Dim exist As Boolean = False
-                                    If CBool(availableStatusList IsNot Nothing AndAlso availableStatusList.Count > 0) Then
+                                    If availableStatusList IsNot Nothing AndAlso availableStatusList.Count > 0 Then
                                         For Each ds As DocumentStatus In availableStatusList
                                             If ds.DocumentStatusId = newStatus Then
                                                 exist = True
@@ -1037,7 +1037,7 @@ Namespace Model
                                     Dim currentDocumentObject As Document = DirectCast(CurrentObject, Document)
                                     Dim activeCodes As GartaNiaObjectList(Of AutomaticDiscardingCode) = AutomaticDiscardingCode.LoadAll(DatabaseProvider)
                                     Dim newCode As Integer = CInt(fieldValues.FieldValue)
-                                    If CBool(activeCodes.Where(Function(x) x.Enabled AndAlso x.AutomaticDiscardingCodeId = newCode).Count > 0) Then
+                                    If activeCodes.Where(Function(x) x.Enabled AndAlso x.AutomaticDiscardingCodeId = newCode).Count > 0 Then
                                         _ObjectChanged = _ObjectChanged Or Not currentDocumentObject.AutomaticDiscardingCodeId = newCode
                                         currentDocumentObject.AutomaticDiscardingCodeId = newCode
 
@@ -1055,7 +1055,7 @@ Namespace Model
                                 Case MicrosoftOfficeProperty.GartaniaBuiltInField.FileTypeId
                                     Dim fi As File = DirectCast(CurrentObject, File)
                                     Dim ft As FileType = FileType.LoadById(DatabaseProvider, CInt(fieldValues.FieldValue))
-                                    If CBool(ft IsNot Nothing AndAlso fi.TypeId <> ft.FileTypeId) Then
+                                    If ft IsNot Nothing AndAlso fi.TypeId <> ft.FileTypeId Then
                                         ' As for documents: save pending edits, change the type in
                                         ' the store, then reload so later edits use the converted
                                         ' file.
@@ -1074,7 +1074,7 @@ Namespace Model
                                     If newCode = 0 Then
                                         _ObjectChanged = _ObjectChanged Or Not currentFileObject.AutomaticDiscardingCodeId = newCode
                                         currentFileObject.AutomaticDiscardingCodeId = 0
-                                    ElseIf CBool(activeCodes.Where(Function(x) x.Enabled AndAlso x.AutomaticDiscardingCodeId = newCode).Count > 0) Then
+                                    ElseIf activeCodes.Where(Function(x) x.Enabled AndAlso x.AutomaticDiscardingCodeId = newCode).Count > 0 Then
                                         _ObjectChanged = _ObjectChanged Or Not currentFileObject.AutomaticDiscardingCodeId = newCode
                                         currentFileObject.AutomaticDiscardingCodeId = newCode
                                     End If
@@ -1087,9 +1087,9 @@ Namespace Model
                                     ' effect in the store at once, only when the state differs,
                                     ' and do not set _ObjectChanged.
                                     Dim newLockStatus As Boolean = CBool(fieldValues.FieldValue)
-                                    If CBool(newLockStatus AndAlso Not fi.Locked) Then
+                                    If newLockStatus AndAlso Not fi.Locked Then
                                         File.Lock(DatabaseProvider, fi.Id)
-                                    ElseIf CBool(Not newLockStatus AndAlso fi.Locked) Then
+                                    ElseIf Not newLockStatus AndAlso fi.Locked Then
                                         File.Unlock(DatabaseProvider, fi.Id)
                                     End If
 
@@ -1098,12 +1098,12 @@ Namespace Model
                             End Select
                         Case Enums.TableId.Notification
 
-                            If CBool(builtfield = MicrosoftOfficeProperty.GartaniaBuiltInField.TaskAssignedTo) Then
+                            If builtfield = MicrosoftOfficeProperty.GartaniaBuiltInField.TaskAssignedTo Then
                                 Dim tNotif As Notification.TaskNotification = DirectCast(CurrentObject, Notification.TaskNotification)
-                                If CBool(fieldValues.IsValueSet AndAlso fieldValues.PickerDataList.Count > 0) Then
+                                If fieldValues.IsValueSet AndAlso fieldValues.PickerDataList.Count > 0 Then
                                     tNotif.AssignedToId = fieldValues.PickerDataList(fieldValues.PickerDataList.Count - 1).RecordId
                                     _ObjectChanged = True
-                                ElseIf CBool(fieldValues.IsSetToClear) Then
+                                ElseIf fieldValues.IsSetToClear Then
                                     tNotif.AssignedToId = 0
                                     _ObjectChanged = True
                                 End If
@@ -1141,7 +1141,7 @@ Namespace Model
 
                 End If
             Next
-            If CBool(fieldValues.PickerDataList.Count = count) Then
+            If fieldValues.PickerDataList.Count = count Then
                 'The part exist
                 Return True
             Else
@@ -1158,9 +1158,9 @@ Namespace Model
         ''' &lt;customdata&gt;&lt;b&gt;2&lt;/b&gt;&lt;a&gt;1&lt;/a&gt;&lt;/customdata&gt;.
         ''' </summary>
         Private Function CompareCustomData(ByVal first As String, ByVal second As String) As Boolean
-            If CBool(String.IsNullOrEmpty(first) AndAlso String.IsNullOrEmpty(second)) Then
+            If String.IsNullOrEmpty(first) AndAlso String.IsNullOrEmpty(second) Then
                 Return True
-            ElseIf CBool(String.IsNullOrEmpty(first) Or String.IsNullOrEmpty(second)) Then
+            ElseIf String.IsNullOrEmpty(first) Or String.IsNullOrEmpty(second) Then
                 Return False
             End If
 
@@ -1169,7 +1169,7 @@ Namespace Model
             Dim secondDom As New System.Xml.XmlDocument
             secondDom.InnerXml = second
             ' A different child count means different data, without comparing content.
-            If CBool(firstDom.GetElementsByTagName("customdata")(0).ChildNodes.Count <> secondDom.GetElementsByTagName("customdata")(0).ChildNodes.Count) Then
+            If firstDom.GetElementsByTagName("customdata")(0).ChildNodes.Count <> secondDom.GetElementsByTagName("customdata")(0).ChildNodes.Count Then
                 Return False
             End If
             Dim found As Boolean = False
@@ -1179,7 +1179,7 @@ Namespace Model
             For Each node As System.Xml.XmlElement In f
                 found = False
                 For Each node1 As System.Xml.XmlElement In s
-                    If CBool(node.Name = node1.Name And node.InnerText = node1.InnerText) Then
+                    If node.Name = node1.Name And node.InnerText = node1.InnerText Then
                         found = True
                     End If
                 Next
@@ -1195,13 +1195,13 @@ Namespace Model
         ''' reported as a change.
         ''' </summary>
         Private Function PartDataChanged(ByVal first As GartaNiaObjectList(Of Part.Part), ByVal second As GartaNiaObjectList(Of Part.Part)) As Boolean
-            If CBool(Not first.Count = second.Count) Then Return True
+            If Not first.Count = second.Count Then Return True
 
             Dim p1Found As Boolean = False
             For Each p1 In first
                 p1Found = False
                 For Each p2 In second
-                    If CBool(p1.FormFieldId = p2.FormFieldId AndAlso p1.RecordId = p2.RecordId AndAlso p1.PartTableId = p2.PartTableId AndAlso p1.PartRecordId = p2.PartRecordId) Then
+                    If p1.FormFieldId = p2.FormFieldId AndAlso p1.RecordId = p2.RecordId AndAlso p1.PartTableId = p2.PartTableId AndAlso p1.PartRecordId = p2.PartRecordId Then
                         p1Found = True
                     End If
                 Next
