@@ -196,7 +196,7 @@ Namespace Model
             Else
                 If provider Is Nothing Then Throw New ArgumentNullException("provider")
                 If FileTypeId <= 0 Then Throw New ArgumentOutOfRangeException(CONST_RETURN_FILE_TYPE_ID, FileTypeId, "The parameter have a value above 0")
-                Return provider.FileType.LoadById(CInt(FileTypeId))
+                Return provider.FileType.LoadById(FileTypeId)
             End If
         End Function
 

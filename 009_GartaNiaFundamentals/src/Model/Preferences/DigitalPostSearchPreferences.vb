@@ -286,8 +286,8 @@ Namespace Model.Preferences
 			If (Me.SearchUserIdList <> preferences.SearchUserIdList) Then Return False
 			If (Me.ShipmentStatusId <> preferences.ShipmentStatusId) Then Return False
 
-			If (CType(Me.StartedDateFrom, Date) <> CType(preferences.StartedDateFrom, Date)) Then Return False
-			If (CType(Me.StartedDateTo, Date) <> CType(preferences.StartedDateTo, Date)) Then Return False
+			If (Me.StartedDateFrom <> preferences.StartedDateFrom) Then Return False
+			If (Me.StartedDateTo <> preferences.StartedDateTo) Then Return False
 
 			If ((Me.StartedCustomTimePeriod IsNot Nothing AndAlso preferences.StartedCustomTimePeriod Is Nothing) _
 			  OrElse (Me.StartedCustomTimePeriod Is Nothing AndAlso preferences.StartedCustomTimePeriod IsNot Nothing)) Then Return False
@@ -300,8 +300,8 @@ Namespace Model.Preferences
 				End If
 			End If
 
-			If (CType(Me.DeliveryDateFrom, Date) <> CType(preferences.DeliveryDateFrom, Date)) Then Return False
-			If (CType(Me.DeliveryDateTo, Date) <> CType(preferences.DeliveryDateTo, Date)) Then Return False
+			If (Me.DeliveryDateFrom <> preferences.DeliveryDateFrom) Then Return False
+			If (Me.DeliveryDateTo <> preferences.DeliveryDateTo) Then Return False
 
 			If ((Me.DeliveryCustomTimePeriod IsNot Nothing AndAlso preferences.DeliveryCustomTimePeriod Is Nothing) _
 			  OrElse (Me.DeliveryCustomTimePeriod Is Nothing AndAlso preferences.DeliveryCustomTimePeriod IsNot Nothing)) Then Return False

@@ -268,7 +268,7 @@ Namespace Model.WFForm
         Throw New ArgumentNullException("provider")
       End If
       Dim obj As New FormFolder(provider)
-      Return DirectCast(obj, FormFolder)
+      Return obj
     End Function
 
     Public Shared Function LoadById(provider As Provider, formFolderId As Integer) As FormFolder

@@ -70,7 +70,7 @@ Public Class GroupArrayList
             currentGroup.SynchronizeSource = Me.SynchronizeSource
             currentGroup.Sid = xmlNode.Attributes("sid").Value
             currentGroup.DistinguishedName = xmlNode.Attributes("distinguishedname").Value
-            Me.Add(CType(currentGroup, Group))
+            Me.Add(currentGroup)
         Next
 
     End Sub
