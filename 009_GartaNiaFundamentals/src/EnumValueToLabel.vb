@@ -2285,7 +2285,7 @@ Public Class EnumValueToLabel
     ''' The explicit -1 case and Case Else both give an empty text.
     ''' </summary>
     Public Shared Function EnumValueToString(ByVal enumValue As SigningEnums.SignerRole) As String
-        Select Case CType(enumValue, SigningEnums.SignerRole)
+        Select Case enumValue
             Case SigningEnums.SignerRole.Signer
                 Return Label.GetLabel("@sign_asigner")
             Case SigningEnums.SignerRole.Approver
@@ -2294,7 +2294,7 @@ Public Class EnumValueToLabel
                 Return Label.GetLabel("@SignPrepareForSignForm_FinalCopy")
             Case SigningEnums.SignerRole.DistributionList
                 Return Label.GetLabel("@SelectSignerForm_DistributionList")
-            Case CType(-1, SigningEnums.SignerRole)
+            Case SigningEnums.SignerRole.Undefined
                 Return ""
             Case Else
                 Return String.Empty
