@@ -436,33 +436,33 @@ Namespace Model.Users
 		''' UserType is written as its integer value.
 		''' </summary>
 		Public Overrides Function ToXml(ByVal parentElement As XmlElement) As XmlElement
-			Dim product As XmlElement = MyBase.ToXml(parentElement)
-			SetAttribute(product, "userId", Me.UserId)
-			SetAttribute(product, "displayName", Me.DisplayName)
-			SetAttribute(product, "account", Me.Account)
+			Dim element As XmlElement = MyBase.ToXml(parentElement)
+			SetAttribute(element, "userId", Me.UserId)
+			SetAttribute(element, "displayName", Me.DisplayName)
+			SetAttribute(element, "account", Me.Account)
 
-			SetAttribute(product, "initials", Me.Initials)
-			SetAttribute(product, "firstName", Me.FirstName)
-			SetAttribute(product, "lastName", Me.LastName)
-			SetAttribute(product, "description", Me.Description)
+			SetAttribute(element, "initials", Me.Initials)
+			SetAttribute(element, "firstName", Me.FirstName)
+			SetAttribute(element, "lastName", Me.LastName)
+			SetAttribute(element, "description", Me.Description)
 
-			SetAttribute(product, "title", Me.Title)
-			SetAttribute(product, "department", Me.Department)
-			SetAttribute(product, "company", Me.Company)
-			SetAttribute(product, "managerId", Me.ManagerId)
-			SetAttribute(product, "office", Me.Office)
+			SetAttribute(element, "title", Me.Title)
+			SetAttribute(element, "department", Me.Department)
+			SetAttribute(element, "company", Me.Company)
+			SetAttribute(element, "managerId", Me.ManagerId)
+			SetAttribute(element, "office", Me.Office)
 
-			SetAttribute(product, "userType", CInt(Me.UserType))
-			SetAttribute(product, "hasPassword", Me.HasPassword)
-			SetAttribute(product, "nemIdPid", Me.NemIdPid)
-			SetAttribute(product, "cpr", Me.Cpr)
+			SetAttribute(element, "userType", CInt(Me.UserType))
+			SetAttribute(element, "hasPassword", Me.HasPassword)
+			SetAttribute(element, "nemIdPid", Me.NemIdPid)
+			SetAttribute(element, "cpr", Me.Cpr)
 
 
-			SetAttribute(product, "defaultPageId", Me.DefaultPageId)
-			SetAttribute(product, "language", Me.Language)
-			SetAttribute(product, "isDefinedBySetting", Me.IsDefinedBySetting)
+			SetAttribute(element, "defaultPageId", Me.DefaultPageId)
+			SetAttribute(element, "language", Me.Language)
+			SetAttribute(element, "isDefinedBySetting", Me.IsDefinedBySetting)
 
-			Return product
+			Return element
 		End Function
 
 		Public Overloads Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As XmlElement) As UserInformation

@@ -243,22 +243,22 @@ Namespace Model.Users
 		''' left out when it is empty.
 		''' </summary>
 		Public Overrides Function ToXml(ByVal parentElement As XmlElement) As XmlElement
-			Dim product As XmlElement = MyBase.ToXml(parentElement)
-			SetAttribute(product, "userMobileId", Me.UserMobileId)
-			SetAttribute(product, "userId", Me.UserId)
-			SetAttribute(product, "guid", Me.GUID.ToString())
-			SetAttribute(product, "firstRequest", Me.FirstRequest)
-			SetAttribute(product, "lastRequest", Me.LastRequest)
-			SetAttribute(product, "expire", Me.Expires)
+			Dim element As XmlElement = MyBase.ToXml(parentElement)
+			SetAttribute(element, "userMobileId", Me.UserMobileId)
+			SetAttribute(element, "userId", Me.UserId)
+			SetAttribute(element, "guid", Me.GUID.ToString())
+			SetAttribute(element, "firstRequest", Me.FirstRequest)
+			SetAttribute(element, "lastRequest", Me.LastRequest)
+			SetAttribute(element, "expire", Me.Expires)
 
-			SetAttribute(product, "deviceId", Me.DeviceId)
-			SetAttribute(product, "deviceType", Me.DeviceType)
-			SetAttribute(product, "userName", Me.UserName)
+			SetAttribute(element, "deviceId", Me.DeviceId)
+			SetAttribute(element, "deviceType", Me.DeviceType)
+			SetAttribute(element, "userName", Me.UserName)
 			If Not String.IsNullOrEmpty(Me.PlayerId) Then
-				SetAttribute(product, "playerId", Me.PlayerId)
+				SetAttribute(element, "playerId", Me.PlayerId)
 			End If
 
-			Return product
+			Return element
 		End Function
 
 		Public Overloads Shared Function FromXml(ByVal provider As Provider, ByVal currentElement As XmlElement) As UserMobile
