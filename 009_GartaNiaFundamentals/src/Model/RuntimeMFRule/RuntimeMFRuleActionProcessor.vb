@@ -364,8 +364,8 @@ Namespace Model.RuntimeMFRule
                             End If
                         Case Enums.Designer.BaseFieldType.Record
                             Dim nodeType As Enums.NodeType = CType(valueComboItem.TypeMember, Enums.NodeType)
-                            Dim constrainWorkspaceSelect As Boolean = True
-                            Dim tableId As Enums.TableId = Enums.Convert.NodeTypeToTableId(nodeType, constrainWorkspaceSelect)
+                            Dim isDefined As Boolean = True
+                            Dim tableId As Enums.TableId = Enums.Convert.NodeTypeToTableId(nodeType, isDefined)
                             If valueComboItem.TypeMember = -1 Then
 
                                 If Me.GartaNiaFieldsSystemValues.ContainsKey(valueComboItem.NameMember) Then

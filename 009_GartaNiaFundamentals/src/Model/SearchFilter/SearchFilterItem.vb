@@ -1119,8 +1119,8 @@ Done:
                 Case GetType(SearchFilterHasWebPage).Name
                     Return SearchFilterHasWebPage.FromXml(provider, currentElement)
                 Case Else
-                    Dim eventList As String = String.Format("102171 - Debug: SearchFilterItem.FromXml is Nothing. Name: {0}", currentElement.Name) + vbCrLf + Environment.StackTrace
-                    Model.Log.LogException.LogFromServer(provider, eventList, False)
+                    Dim exceptionMessage As String = String.Format("102171 - Debug: SearchFilterItem.FromXml is Nothing. Name: {0}", currentElement.Name) + vbCrLf + Environment.StackTrace
+                    Model.Log.LogException.LogFromServer(provider, exceptionMessage, False)
             End Select
             Return Nothing
         End Function
@@ -1144,8 +1144,8 @@ Done:
                             Dim show As Boolean = SerializableObject.GetBoolean(itemElement, "showFilter")
                             resultDictionary.Add(filterItem, show)
                         Else
-                            Dim eventList As String = String.Format("102171 - Debug: SearchFilterItem.FromXml is Nothing. itemElement.Name: {0}", itemElement.Name) + vbCrLf + Environment.StackTrace
-                            Model.Log.LogException.LogFromServer(provider, eventList, False)
+                            Dim exceptionMessage As String = String.Format("102171 - Debug: SearchFilterItem.FromXml is Nothing. itemElement.Name: {0}", itemElement.Name) + vbCrLf + Environment.StackTrace
+                            Model.Log.LogException.LogFromServer(provider, exceptionMessage, False)
 
                         End If
                     End If

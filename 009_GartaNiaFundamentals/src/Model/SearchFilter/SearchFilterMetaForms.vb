@@ -178,14 +178,14 @@ Namespace Model.SearchFilter
 							value = FieldDictionary(fld)
 
 							If Not String.IsNullOrEmpty(value) Then
-								Dim memberByEmail As String = ""
+								Dim nameFieldName As String = ""
 								Dim nameSetting = Settings.AllSettings(Setting.SettingEnum.SEARCH_NAME_FIELD)
 								If nameSetting IsNot Nothing Then
-									memberByEmail = CStr(nameSetting.Value(Setting.TypeSetting.UserSetting, False))
+									nameFieldName = CStr(nameSetting.Value(Setting.TypeSetting.UserSetting, False))
 								End If
 
 								'Mark all special characters for DT search if Name field
-								If Not String.IsNullOrEmpty(memberByEmail) AndAlso fld.Name.ToLower.Equals(memberByEmail.ToLower) Then
+								If Not String.IsNullOrEmpty(nameFieldName) AndAlso fld.Name.ToLower.Equals(nameFieldName.ToLower) Then
 									For Each item In dtSearchSpecialCharsHandler.SubstitutionDictionary
 										value = value.Replace(item.Key, item.Value)
 									Next

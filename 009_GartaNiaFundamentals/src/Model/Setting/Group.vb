@@ -53,9 +53,9 @@ Namespace Model.Setting
 
         If settingsList IsNot Nothing Then
           Dim count As Integer = 0
-          For Each searchResultTemp As Setting In settingsList
-            If searchResultTemp IsNot Nothing AndAlso Not _Settings.Contains(searchResultTemp) Then
-              _Settings.Add(searchResultTemp)
+          For Each settingItem As Setting In settingsList
+            If settingItem IsNot Nothing AndAlso Not _Settings.Contains(settingItem) Then
+              _Settings.Add(settingItem)
 
               count += 1
               If onlyFirstItemsCount > 0 AndAlso count >= onlyFirstItemsCount Then

@@ -1169,13 +1169,13 @@ Namespace Model.Signing
                 ' An envelope with fewer than two signers cannot hold a duplicate, so the loop is
                 ' skipped.
                 If Not (env.Signers(False).Count < 2) Then
-                  For Each elevatedSigner As Signer In env.Signers(False)
-                    If elevatedSigner IsNot Nothing AndAlso
-                      Not String.IsNullOrEmpty(elevatedSigner.SignerEmail) Then
+                  For Each currentSigner As Signer In env.Signers(False)
+                    If currentSigner IsNot Nothing AndAlso
+                      Not String.IsNullOrEmpty(currentSigner.SignerEmail) Then
                       ' The signer itself is skipped by SignerId. The comparison uses the trimmed
                       ' signerEmail argument, not the stored SignerEmail of signer.
-                      If (Not elevatedSigner.SignerId.Equals(signer.SignerId)) AndAlso
-                        (elevatedSigner.SignerEmail = signerEmail) Then
+                      If (Not currentSigner.SignerId.Equals(signer.SignerId)) AndAlso
+                        (currentSigner.SignerEmail = signerEmail) Then
                         errorMsg = Fundamentals.Label.GetLabel("@ShouldBeUnique")
                         validationCompleted = False
                         Exit For

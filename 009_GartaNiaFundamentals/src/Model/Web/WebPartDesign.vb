@@ -540,8 +540,8 @@ Namespace Model.Web
         ' are reused instead of saved again.
         For Each node As Xml.XmlNode In XmlRootElement.ChildNodes
           If node.Name = "WebFile" Then
-            Dim orgBy As WebFile = WebFile.ImportFromXml(provider, node.OuterXml, importSerializer)
-            Dim webFileFromDB As WebFile = WebFile.LoadByGuid(provider, orgBy.WebFileGuid, False)
+            Dim importedWebFile As WebFile = WebFile.ImportFromXml(provider, node.OuterXml, importSerializer)
+            Dim webFileFromDB As WebFile = WebFile.LoadByGuid(provider, importedWebFile.WebFileGuid, False)
             If webFileFromDB Is Nothing Then
               ' The parent folder is matched by Guid because folder ids differ between databases.
               ' The loop does not stop early, so the last matching folder wins.
@@ -549,18 +549,18 @@ Namespace Model.Web
               Dim availableWebFolders As GartaNiaObjectList(Of WebFolder) = WebFolder.LoadAll(provider)
               For Each folder As WebFolder In availableWebFolders
                 If folder.WebFolderGuid = parentWebFolderGuid Then
-                  orgBy.ParentId = folder.WebFolderId
+                  importedWebFile.ParentId = folder.WebFolderId
                 End If
               Next
 
               ' If no folder matched and ParentId is still 0, the file goes into the images upload
               ' folder.
-              If orgBy.ParentId = 0 Then
-                orgBy.ParentId = WebFolder.GetImagesUploadFolderId(provider)
+              If importedWebFile.ParentId = 0 Then
+                importedWebFile.ParentId = WebFolder.GetImagesUploadFolderId(provider)
               End If
 
-              orgBy.Save(appRoot, relativePath)
-              webFilesOriginal.Add(orgBy)
+              importedWebFile.Save(appRoot, relativePath)
+              webFilesOriginal.Add(importedWebFile)
             Else
               webFilesOriginal.Add(webFileFromDB)
             End If

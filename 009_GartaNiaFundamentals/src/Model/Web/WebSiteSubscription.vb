@@ -253,10 +253,10 @@ Namespace Model.Web
       If webUserSubscriptions IsNot Nothing AndAlso webUserSubscriptions.Count >= 1 Then
         ' Only the current user's first match is updated. Any other subscriptions of that user
         ' stay as they are.
-        Dim deviceIdentifier As WebSiteSubscription = webUserSubscriptions.FirstOrDefault(Function(s) s.UserId = provider.CurrentUser.UserId)
-        If deviceIdentifier IsNot Nothing Then
-          deviceIdentifier.NotificationSent = False
-          deviceIdentifier.Save()
+        Dim userSubscription As WebSiteSubscription = webUserSubscriptions.FirstOrDefault(Function(s) s.UserId = provider.CurrentUser.UserId)
+        If userSubscription IsNot Nothing Then
+          userSubscription.NotificationSent = False
+          userSubscription.Save()
         End If
       End If
     End Sub
