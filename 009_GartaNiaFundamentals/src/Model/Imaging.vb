@@ -217,15 +217,15 @@ Namespace Model
 				If sourceBitmap Is Nothing Then Return sourceBitmap
 				If Not IsTableIdNeedCropToCircle(tableId) Then Return sourceBitmap
 
-				Dim repair0 As System.Drawing.Bitmap = ImageCropToCircleByAntiAlias(provider, sourceBitmap, tableId)
-				If repair0 Is Nothing Then
+				Dim croppedBitmap As System.Drawing.Bitmap = ImageCropToCircleByAntiAlias(provider, sourceBitmap, tableId)
+				If croppedBitmap Is Nothing Then
 
 					Return sourceBitmap
 				End If
 
 				' The padded canvas comes back unchanged when padding is outside 1 to 20.
-				repair0 = ImageIncreaseCanvasSize(provider, repair0, padding)
-				Return repair0
+				croppedBitmap = ImageIncreaseCanvasSize(provider, croppedBitmap, padding)
+				Return croppedBitmap
 
 			Catch ex As Exception
 				Dim Function_name As String = "13500815"

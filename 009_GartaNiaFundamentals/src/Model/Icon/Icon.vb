@@ -23,9 +23,9 @@ Public Class Icon
     End Sub
 
     Public Shared Function Create(provider As Provider) As Icon
-        Dim resourceNote As New Icon(provider)
+        Dim newIcon As New Icon(provider)
 
-        Return resourceNote
+        Return newIcon
     End Function
 
     ''' <summary>
@@ -34,11 +34,11 @@ Public Class Icon
     ''' </summary>
     Public Shared Function Create(provider As Provider, name As String, image_16x16 As Image, image_32x32 As Image) As Icon
 
-        Dim resourceNote As New Icon(provider) With {.Name = name,
+        Dim newIcon As New Icon(provider) With {.Name = name,
                                                        ._Image16x16 = image_16x16,
                                                        ._Image32x32 = image_32x32}
 
-        Return resourceNote
+        Return newIcon
     End Function
 
     Public Overrides Sub Reload()
