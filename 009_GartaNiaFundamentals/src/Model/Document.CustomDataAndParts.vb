@@ -242,51 +242,51 @@ Namespace Model
                             ' This placeholder produces no part here.
                             If t.Id = DesignerFieldValuePlaceholder.LoginAtBrginningOfFillingPlaceholder Then Continue For
 
-                            Dim allProps As Fundamentals.Model.Part.UserPart = UserPart.Create(provider)
+                            Dim part As Fundamentals.Model.Part.UserPart = UserPart.Create(provider)
 
                             Select Case t.Id
                                 Case DesignerFieldValuePlaceholder.CurrentUserPlaceholder
                                     ' With no current user, the id and name keep their values from
                                     ' Create.
                                     If Not provider.CurrentUser Is Nothing Then
-                                        allProps.PartRecordId = provider.CurrentUser.UserId
-                                        allProps.DisplayName = provider.CurrentUser.UserName
+                                        part.PartRecordId = provider.CurrentUser.UserId
+                                        part.DisplayName = provider.CurrentUser.UserName
                                     End If
 
                                 Case DesignerFieldValuePlaceholder.ManagerOfCurrentUserPlaceholder
                                     If Not provider.CurrentUser Is Nothing Then
-                                        allProps.PartRecordId = provider.CurrentUser.ManagerId
-                                        allProps.DisplayName = provider.CurrentUser.ManagerName
+                                        part.PartRecordId = provider.CurrentUser.ManagerId
+                                        part.DisplayName = provider.CurrentUser.ManagerName
                                     End If
 
                                 Case DesignerFieldValuePlaceholder.NoValuePlaceholder
                                     Continue For
 
                                 Case Else
-                                    allProps.PartRecordId = t.Id
-                                    allProps.DisplayName = t.Name
+                                    part.PartRecordId = t.Id
+                                    part.DisplayName = t.Name
 
                             End Select
 
-                            allProps.PartTableId = TableId.UserTable
-                            allProps.TableId = TableId.DocumentTable
+                            part.PartTableId = TableId.UserTable
+                            part.TableId = TableId.DocumentTable
 
                             ' Looked up by the alias as written, not lowercased, unlike the
                             ' element names in the custom data.
                             y.Field = fieldsDictionary.Item(y.BaseFieldAlias)
 
-                            allProps.FormFieldId = y.Field.FieldId
-                            allProps.FieldName = y.Field.Name
-                            allProps.FieldLabel = y.Field.Label
+                            part.FormFieldId = y.Field.FieldId
+                            part.FieldName = y.Field.Name
+                            part.FieldLabel = y.Field.Label
 
                             ' Entries resolving to id 0 add no part. This covers a user with no
                             ' manager, or no current user, where the id keeps its value from
                             ' Create. The field lookup above still runs for such entries.
-                            If allProps.PartRecordId = 0 Then
+                            If part.PartRecordId = 0 Then
                                 Continue For
                             End If
 
-                            AddPartToParts(allProps, document.PartList)
+                            AddPartToParts(part, document.PartList)
 
                         Next
                     End If

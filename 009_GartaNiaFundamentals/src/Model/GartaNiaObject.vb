@@ -585,8 +585,8 @@ Namespace Model
         ''' LoadGartaniaObjectById does not handle throws.
         ''' </summary>
         Public Shared Function GetLockedState(ByVal provider As Provider, ByVal id As Integer, ByVal nodeType As NodeType, ByRef locked As Boolean, ByRef parentFileIsLocked As Boolean) As Boolean
-            Dim docunotteObject As GartaNiaObject = GartaNiaObject.LoadGartaniaObjectById(provider, id, GartaNia.Fundamentals.Enums.Convert.NodeTypeToTableId(nodeType, True))
-            If docunotteObject Is Nothing Then
+            Dim loadedObject As GartaNiaObject = GartaNiaObject.LoadGartaniaObjectById(provider, id, GartaNia.Fundamentals.Enums.Convert.NodeTypeToTableId(nodeType, True))
+            If loadedObject Is Nothing Then
                 locked = False
                 parentFileIsLocked = False
                 Return False
@@ -594,20 +594,20 @@ Namespace Model
 
             Select Case nodeType
                 Case NodeType.File
-                    locked = DirectCast(docunotteObject, Model.File).Locked
+                    locked = DirectCast(loadedObject, Model.File).Locked
                     parentFileIsLocked = False
 
                 Case NodeType.FileFolder
                     locked = False
-                    parentFileIsLocked = DirectCast(docunotteObject, FileFolder).ParentFileIsLocked
+                    parentFileIsLocked = DirectCast(loadedObject, FileFolder).ParentFileIsLocked
 
                 Case NodeType.FormFolder
                     locked = False
-                    parentFileIsLocked = DirectCast(docunotteObject, WFForm.FormFolder).ParentFileIsLocked
+                    parentFileIsLocked = DirectCast(loadedObject, WFForm.FormFolder).ParentFileIsLocked
 
                 Case NodeType.Document
-                    locked = DirectCast(docunotteObject, Document).Locked
-                    parentFileIsLocked = DirectCast(docunotteObject, Document).ParentFileIsLocked
+                    locked = DirectCast(loadedObject, Document).Locked
+                    parentFileIsLocked = DirectCast(loadedObject, Document).ParentFileIsLocked
             End Select
 
             Return True ' We loaded locked state succesfully

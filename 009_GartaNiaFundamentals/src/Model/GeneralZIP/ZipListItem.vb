@@ -16,11 +16,11 @@ Public Class ZipListItem
     ''' second are ignored.
     ''' </summary>
     Public Shared Function Parse(ByVal nodeString As String) As ZipListItem
-        Dim leftOverParts As String() = nodeString.Split(","c)
-        If leftOverParts.Length < 2 Then Return Nothing
+        Dim parts As String() = nodeString.Split(","c)
+        If parts.Length < 2 Then Return Nothing
 
         Try
-            Return New ZipListItem(CType(leftOverParts(0), Integer), CType(leftOverParts(1), NodeType))
+            Return New ZipListItem(CType(parts(0), Integer), CType(parts(1), NodeType))
         Catch ex As Exception
         End Try
         Return Nothing
