@@ -101,7 +101,7 @@ Namespace UserInterface.Forms
 
                     For Each item As OUItem In ouItemList
                         'Disallow "DELETE" operation on Journal document image.
-                        canCheckOut = canCheckOut AndAlso item.IsLetterMergeSource = False AndAlso item.IsLetterMergeSourceShortcut = False AndAlso item.IsUsedAsLetterMergeSource = False AndAlso If((item.ParentType = NodeType.Journal AndAlso item.ParentId = 48) OrElse item.ParentType = 135, False, True)
+                        canCheckOut = canCheckOut AndAlso item.IsLetterMergeSource = False AndAlso item.IsLetterMergeSourceShortcut = False AndAlso item.IsUsedAsLetterMergeSource = False AndAlso If((item.ParentType = NodeType.Journal AndAlso item.ParentId = 48) OrElse item.ParentType = NodeType.FavouriteFolder, False, True)
                         canCheckOut = canCheckOut AndAlso CheckDocumentDeletePermissions(item)
 
                         If Not canCheckOut Then 
@@ -344,10 +344,10 @@ Namespace UserInterface.Forms
 
             If CurrentOUTreeExplorer IsNot Nothing Then
 
-                Dim canGoToModules As Boolean = IsSelectionHomogeneous(GetSelectedOUItems, False)
+                Dim typeIsHomogeneous As Boolean = IsSelectionHomogeneous(GetSelectedOUItems, False)
 
-                Dim compoundSelection As Boolean = canGoToModules
-                If ouItemList Is Nothing OrElse ouItemList.Count = 0 Then compoundSelection = False
+                Dim deleteAllowed As Boolean = typeIsHomogeneous
+                If ouItemList Is Nothing OrElse ouItemList.Count = 0 Then deleteAllowed = False
 
                 Dim notStandAloneNotes As Boolean = False
                 Dim notOuDocument As Boolean = True
@@ -377,11 +377,11 @@ Namespace UserInterface.Forms
 
                 SendNumberToClipboardButtonItem.Visible = If(notOuDocument = False,
                                                         False,
-                                                        canGoToModules)
+                                                        typeIsHomogeneous)
 
-                SetEnabledControlsWithChildren(ShareButtonItem, canGoToModules, False, True, True)
+                SetEnabledControlsWithChildren(ShareButtonItem, typeIsHomogeneous, False, True, True)
 
-                If compoundSelection Then
+                If deleteAllowed Then
                     For Each item As OUItem In ouItemList
 
                         Dim canManageDocument As Boolean = True
@@ -395,13 +395,13 @@ Namespace UserInterface.Forms
                         End If
 
                         If Not canManageDocument Then
-                            compoundSelection = False
+                            deleteAllowed = False
                             Exit For
                         End If
                     Next
                 End If
 
-                Me.DeleteButtonItem.Enabled = compoundSelection
+                Me.DeleteButtonItem.Enabled = deleteAllowed
 
                 If notStandAloneNotes OrElse ouItemList Is Nothing OrElse ouItemList.Count = 0 Then
                     Me.VersionsButtonItem.Enabled = False

@@ -47,7 +47,7 @@ Namespace UserInterface.Forms
                 ' Here we decide do we need multiple descision, or not
                 ' Multiple descision - show the form with a list of all checked documents to save
                 ' If not Daily Mail, e.g. Search Results ==> do not use Multiple Descision
-                Dim notMultipleDocumentDescision As Boolean = False
+                Dim multipleDocumentDescision As Boolean = False
 
                 ' The daily mail explorer never counts the selection, so it always keeps the
                 ' singular job it was given.
@@ -59,10 +59,10 @@ Namespace UserInterface.Forms
                     ' True means the combined count is above one, which switches to the plural job
                     ' below. For example, 2 documents and 0 shortcuts give 2 > 1; 1 document alone
                     ' stays singular.
-                    notMultipleDocumentDescision = (nSelectedDocumentsCount + nSelectedShortCutsCount) > 1
+                    multipleDocumentDescision = (nSelectedDocumentsCount + nSelectedShortCutsCount) > 1
                 End If
 
-                If notMultipleDocumentDescision = True Then
+                If multipleDocumentDescision = True Then
                     'Set multiple document job
                     Select Case documentJob
                         Case Enums.Job.Save_Document_To_Clipboard_Desc
@@ -190,7 +190,7 @@ Namespace UserInterface.Forms
                 ' Here we decide do we need multiple descision, or not
                 ' Multiple descision - show the form with a list of all checked documents to save
                 ' If not Daily Mail, e.g. Contact Explorer ==> do not use Multiple Descision
-                Dim notMultipleDocumentDescision As Boolean = False
+                Dim multipleDocumentDescision As Boolean = False
 
                 ' The clipboard job sums documents and shortcuts, counted with False. Other jobs
                 ' count each kind separately with True. So 1 document plus 1 shortcut is a plural
@@ -199,14 +199,14 @@ Namespace UserInterface.Forms
                     ' If Documents and Shortcuts total more than 1
                     Dim nSelectedDocumentsCount As Int32 = Me.CurrentHierarchyItemExplorer.SelectedDocumentsCount(False)
                     Dim nSelectedShortCutsCount As Int32 = Me.CurrentHierarchyItemExplorer.SelectedDocumentShortCutsCount(False)
-                    notMultipleDocumentDescision = (nSelectedDocumentsCount + nSelectedShortCutsCount) > 1
+                    multipleDocumentDescision = (nSelectedDocumentsCount + nSelectedShortCutsCount) > 1
                     'Else For the rest Save documents
                 Else
                     ' If Documents or Shortcuts total more than 1
-                    notMultipleDocumentDescision = Me.CurrentHierarchyItemExplorer.SelectedDocumentsCount(True) > 1 OrElse Me.CurrentHierarchyItemExplorer.SelectedDocumentShortCutsCount(True) > 1
+                    multipleDocumentDescision = Me.CurrentHierarchyItemExplorer.SelectedDocumentsCount(True) > 1 OrElse Me.CurrentHierarchyItemExplorer.SelectedDocumentShortCutsCount(True) > 1
                 End If
 
-                If notMultipleDocumentDescision = True Then
+                If multipleDocumentDescision = True Then
                     'Set multiple document job
                     Select Case documentJob
                         Case Enums.Job.Save_Document_To_Clipboard_Desc
@@ -284,7 +284,7 @@ Namespace UserInterface.Forms
             ' keeps its default value and a FileAction is built instead, with Id left at 0.
             If job = documentJob Then
                 'Check document internal structure 
-                Dim enrolledInSubGartaNia As Boolean = False
+                Dim hasNonDocumentItem As Boolean = False
                 If isRelatedProjectsTreeVisible Then
                     ' Any selected item that is not a document or a document shortcut, such as a
                     ' folder, aborts the whole save. The loop stops at the first one found.
@@ -293,7 +293,7 @@ Namespace UserInterface.Forms
                             Case Enums.NodeType.Document, Enums.NodeType.DocumentShortCut
                                 ' OK
                             Case Else
-                                enrolledInSubGartaNia = True
+                                hasNonDocumentItem = True
                                 Exit For
                         End Select
                     Next
@@ -302,12 +302,12 @@ Namespace UserInterface.Forms
                         Case Enums.NodeType.Document, Enums.NodeType.DocumentShortCut
                             ' OK
                         Case Else
-                            enrolledInSubGartaNia = True
+                            hasNonDocumentItem = True
                     End Select
                 End If
                 ' No action runs for a non-document item; the debug exception is raised and the
                 ' method returns.
-                If enrolledInSubGartaNia Then
+                If hasNonDocumentItem Then
                     ThrowDebugException(New Exception("Debug exception: DEV say: GartaNiaExplorer - SaveDocument - attempt load document for not document OUItem!"))
                     Exit Sub
                 End If
