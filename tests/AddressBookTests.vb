@@ -97,6 +97,20 @@ Public Class AddressBookTests
         Assert.Empty(Records(data, "GroupRelation"))
     End Sub
 
+    ''' <summary>An AD group without members, selected by a user who may make groups but not delete them: its delete button stays off.</summary>
+    <Fact>
+    Public Sub AddressBook_KeepsDeleteOffForAGroupWithoutTheDeletePermission()
+        ' In this test's own copy of the data: the roles without group delete (78503), and an AD group not in use.
+        Dim data = ServerStandIn.CopyData()
+        Dim document = XDocument.Load(data)
+        document.Descendants("OrganizationalFunction").Where(Function(f) CStr(f.Attribute("functionId")) = "78503").Remove()
+        document.Root.Element("records").Add(New XElement("Group", New XAttribute("groupId", "3"), New XAttribute("name", "Sales"), New XAttribute("description", ""), New XAttribute("notes", ""), New XAttribute("email", ""), New XAttribute("syncronizesource", "0"), New XAttribute("synchronizeflag", "0"), New XAttribute("sid", "S-1-5-21-1-1001"), New XAttribute("distinguishedname", "CN=Sales"), New XAttribute("disabled", "0"), New XAttribute("isLocal", "0"), New XAttribute("organizationalUnit", "0"), New XAttribute("securityGroup", "1"), New XAttribute("mailGroup", "0"), New XAttribute("departmentGroup", "0"), New XAttribute("departmentManagerId", "0")))
+        document.Save(data)
+        Dim output = Run("AddressBookGroupDelete", data)
+        Assert.Contains("groups of ADGroup: Domain Users, Sales" & vbLf, output)
+        Assert.Contains("delete enabled: False" & vbLf, output)
+    End Sub
+
     ''' <summary>A (disabled) user of a group hidden with the ribbon's hide button.</summary>
     <Fact>
     Public Sub AddressBook_HidesAUser()
@@ -379,6 +393,15 @@ Public Module AddressBookGroupTreeTry
         Console.WriteLine("delete enabled: " & AddressBookTry.OnUi(explorer, Function() CType(AddressBookTry.Member(explorer, "ABDeleteButtonItem"), DevComponents.DotNetBar.ButtonItem).Enabled))
         AddressBookTry.Click(explorer, "ABDeleteButtonItem")
         AddressBookTry.OnUi(explorer, Sub() Console.WriteLine("after group delete: " & String.Join(", ", AddressBookTry.Tree(explorer).GetLocalGroupRootNode().Nodes.Cast(Of DevComponents.AdvTree.Node)().Select(Function(n) n.Text))))
+    End Sub
+End Module
+
+''' <summary>Selects the AD group Sales and prints whether the ribbon's delete button is on.</summary>
+Public Module AddressBookGroupDeleteTry
+    Public Sub Run(explorer As Form)
+        AddressBookTry.Open(explorer)
+        AddressBookTry.SelectGroup(explorer, "ADGroup", "Sales")
+        Console.WriteLine("delete enabled: " & AddressBookTry.OnUi(explorer, Function() CType(AddressBookTry.Member(explorer, "ABDeleteButtonItem"), DevComponents.DotNetBar.ButtonItem).Enabled))
     End Sub
 End Module
 

@@ -442,7 +442,7 @@ Partial Public Class GartaNiaExplorer
                     ' blocks deletion.
                     ABDeleteButtonItem.Enabled = bGroupPermissionDelete And InUse = UseStatus.NotInUse
                 Case GroupNode.GroupTypes.UserGroup
-                    ABDeleteButtonItem.Enabled = InUse <> UseStatus.InUse
+                    ABDeleteButtonItem.Enabled = bGroupPermissionDelete And InUse <> UseStatus.InUse
                 Case GroupNode.GroupTypes.All
                     ABDeleteButtonItem.Enabled = False
             End Select
