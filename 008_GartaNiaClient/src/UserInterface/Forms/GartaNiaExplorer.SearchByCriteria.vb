@@ -136,7 +136,7 @@ Partial Public Class GartaNiaExplorer
     Public Sub RemoveSearchCriteria(ByVal criteria As Fundamentals.Model.SearchCriteria)
         ' The filter control is cleared only when the removed criteria is the one currently loaded
         ' in it.
-        If SearchFilterFlowControl IsNot Nothing AndAlso SearchFilterFlowControl.SearchCriteria.SearchCriteriaId = criteria.SearchCriteriaId Then
+        If SearchFilterFlowControl IsNot Nothing AndAlso SearchFilterFlowControl.SearchCriteria IsNot Nothing AndAlso SearchFilterFlowControl.SearchCriteria.SearchCriteriaId = criteria.SearchCriteriaId Then
             SearchFilterFlowControl.SearchCriteria = Nothing
         End If
     End Sub
