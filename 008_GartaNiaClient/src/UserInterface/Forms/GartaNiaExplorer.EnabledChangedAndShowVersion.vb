@@ -399,7 +399,7 @@ Namespace UserInterface.Forms
             If Me.IgnoreCheckRibbonButtons Then Exit Sub
             If showVersionButtonItemViewStart Is Nothing OrElse showVersionButtonItemViewEnd Is Nothing Then
                 Exit Sub
-            ElseIf showVersionButtonItemViewStart.Equals(showVersionButtonItemViewEnd) Then
+            ElseIf showVersionButtonItemViewStart.OuTreeFocused = showVersionButtonItemViewEnd.OuTreeFocused Then
                 Exit Sub
             End If
             Me.RecalcRibbon(True, False)
@@ -407,7 +407,7 @@ Namespace UserInterface.Forms
         End Sub
 
         Public Function ShowVersionButtonItemViewGetCurrent() As ShowVersionButtonItemView
-            Dim currentView As ShowVersionButtonItemView
+            Dim currentView As New ShowVersionButtonItemView
 
             If currentView IsNot Nothing AndAlso Not Me.OUTree.InvokeRequired Then
                 If Me.OUTree.Focused Then
