@@ -92,4 +92,15 @@ Public Class ServerTests
         Assert.Equal("secret", Assert.IsType(Of Setting.PasswordValue)(Setting.Setting.LoadBySettingId(provider, Setting.SettingEnum.CVR_Password))(Setting.TypeSetting.AdminSetting))
     End Sub
 
+    ''' <summary>
+    ''' The administrative mode's first call, without a password, only asks whether one is set: the
+    ''' provider it makes gets that answer and no administrator's rights.
+    ''' </summary>
+    <Fact>
+    Public Sub AdminModeWithoutAPasswordGrantsNoRights()
+        Dim provider = Providers.WebService.Provider.Create(Session.WebServiceSession.Create(), "", "", False, True, False)
+        Assert.Equal(AdministratorLogonResult.PasswordNotSet, provider.AdministratorLogonResult)
+        Assert.False(provider.IsAdmin)
+    End Sub
+
 End Class

@@ -57,13 +57,13 @@ Namespace Model.Providers.WebService
                 End If
             ElseIf tryAdminMode Then
                 ' When no admin password is given, the same empty fields are sent, and admin
-                ' rights are set whatever result comes back.
+                ' rights are set only when the result is Admin.
                 Dim request As Request = New Request()
                 request.Parameters.Add("adminPwd", adminPwd)
                 request.Parameters.Add("oldAdminPwd", oldAdminPwd)
                 request.Parameters.Add("firstTimeLogon", firstTimeLogon)
                 Dim aMode As String = Me.Execute(Job.User_Authenticate, request).ToString()
-                Me._IsAdmin = True
+                Me._IsAdmin = (CInt(aMode) = AdministratorLogonResult.Admin)
                 Me._AdministratorLogonResult = CType(aMode, AdministratorLogonResult)
             End If
 
