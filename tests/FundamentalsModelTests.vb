@@ -243,4 +243,21 @@ Public Class FundamentalsModelTests
         Assert.Equal(10, node.ConvertToFile().ParentFileId)
     End Sub
 
+    ' The mail arguments' XML keeps the SMTP password and the OAuth2 secret out of plain sight and
+    ' reads them back, from XML written so and from XML that holds them as they are.
+    <Fact>
+    Public Sub SmtpArgumentsXmlHoldsNoPlainPassword()
+        Dim arguments As New Objects.SMTPArguments() With {.SMTPPassword = "Mail-Pass-7", .OAuth2_SecretId = "Client-Secret-9"}
+        Dim xml = arguments.ToXmlString()
+        Assert.DoesNotContain("Mail-Pass-7", xml)
+        Assert.DoesNotContain("Client-Secret-9", xml)
+        Dim read As New Objects.SMTPArguments()
+        read.FromXmlString(xml)
+        Assert.Equal("Mail-Pass-7", read.SMTPPassword)
+        Assert.Equal("Client-Secret-9", read.OAuth2_SecretId)
+        read.FromXmlString("<object><SMTPArguments sMTPPassword=""Old-Pass"" useSsl=""1"" potentialExceptionType=""0"" azureCloudInstance=""0"" oAuthExchangeWebServiceURL=""Old-Secret"" /></object>")
+        Assert.Equal("Old-Pass", read.SMTPPassword)
+        Assert.Equal("Old-Secret", read.OAuth2_SecretId)
+    End Sub
+
 End Class

@@ -69,7 +69,8 @@ Namespace Objects
       Me._SMTPMailFrom = Me.GetAttributeValueString(currentElement, "sMTPMailFrom")
       Me._SMTPNameFrom = Me.GetAttributeValueString(currentElement, "sMTPNameFrom")
       Me._SMTPUserName = Me.GetAttributeValueString(currentElement, "sMTPUserName")
-      Me._SMTPPassword = Me.GetAttributeValueString(currentElement, "sMTPPassword")
+      ' The password and the OAuth2 secret are stored encrypted; a value stored as it is reads unchanged.
+      Me._SMTPPassword = Functions.Password.DecryptData(Me.GetAttributeValueString(currentElement, "sMTPPassword"))
       Me._Port = Me.GetAttributeValueString(currentElement, "port")
       Me._UseSsl = Me.GetAttributeValueBoolean(currentElement, "useSsl")
       If currentElement.HasAttribute("securityMode") Then
@@ -83,7 +84,7 @@ Namespace Objects
       Me._OAuth2_TenantId = Me.GetAttributeValueString(currentElement, "oAuthTenantId")
       ' OAuth2_SecretId is stored under the attribute "oAuthExchangeWebServiceURL". Keep this name
       ' the same here and in ToXml, or existing XML no longer loads the value.
-      Me._OAuth2_SecretId = Me.GetAttributeValueString(currentElement, "oAuthExchangeWebServiceURL")
+      Me._OAuth2_SecretId = Functions.Password.DecryptData(Me.GetAttributeValueString(currentElement, "oAuthExchangeWebServiceURL"))
 
     End Sub
 
@@ -94,7 +95,7 @@ Namespace Objects
       Me.SetAttributeValue(currentElement, "sMTPMailFrom", Me._SMTPMailFrom)
       Me.SetAttributeValue(currentElement, "sMTPNameFrom", Me._SMTPNameFrom)
       Me.SetAttributeValue(currentElement, "sMTPUserName", Me._SMTPUserName)
-      Me.SetAttributeValue(currentElement, "sMTPPassword", Me._SMTPPassword)
+      Me.SetAttributeValue(currentElement, "sMTPPassword", If(String.IsNullOrEmpty(Me._SMTPPassword), Me._SMTPPassword, Functions.Password.EncryptData(Me._SMTPPassword)))
       Me.SetAttributeValue(currentElement, "port", Me._Port)
       Me.SetAttributeValue(currentElement, "useSsl", Me._UseSsl)
       Me.SetAttributeValue(currentElement, "securityMode", CType(Me._SecurityMode, Integer))
@@ -103,7 +104,7 @@ Namespace Objects
       Me.SetAttributeValue(currentElement, "azureCloudInstance", CType(Me._OAuth2_AzureCloudInstance, Integer))
       Me.SetAttributeValue(currentElement, "oAuthClientId", Me._OAuth2_ClientId)
       Me.SetAttributeValue(currentElement, "oAuthTenantId", Me._OAuth2_TenantId)
-      Me.SetAttributeValue(currentElement, "oAuthExchangeWebServiceURL", Me._OAuth2_SecretId)
+      Me.SetAttributeValue(currentElement, "oAuthExchangeWebServiceURL", If(String.IsNullOrEmpty(Me._OAuth2_SecretId), Me._OAuth2_SecretId, Functions.Password.EncryptData(Me._OAuth2_SecretId)))
 
       Return currentElement
 
