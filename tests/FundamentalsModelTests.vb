@@ -260,4 +260,20 @@ Public Class FundamentalsModelTests
         Assert.Equal("Old-Secret", read.OAuth2_SecretId)
     End Sub
 
+    ' A document store's XML keeps its password out of plain sight and reads it back; a store
+    ' without a password is written as before.
+    <Fact>
+    Public Sub DocumentStoreXmlHoldsNoPlainPassword()
+        Dim store As New Objects.DocumentStore() With {.Id = 3, .UserName = "archive", .Password = "Store-Pass-5"}
+        Dim xml = store.ToXmlString()
+        Assert.DoesNotContain("Store-Pass-5", xml)
+        Dim read As New Objects.DocumentStore()
+        read.FromXmlString(xml)
+        Assert.Equal("Store-Pass-5", read.Password)
+        Dim withoutPassword As New Objects.DocumentStore() With {.Id = 4}
+        Assert.Contains("password=""""", withoutPassword.ToXmlString())
+        read.FromXmlString("<object><DocumentStore id=""5"" type=""0"" password=""Old-Pass"" /></object>")
+        Assert.Equal("Old-Pass", read.Password)
+    End Sub
+
 End Class

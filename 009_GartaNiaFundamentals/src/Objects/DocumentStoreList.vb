@@ -129,9 +129,8 @@ Public Class DocumentStore
         Me.Type = Me.GetAttributeValueInteger(currentElement, "type")
         Me.UserName = Me.GetAttributeValue(currentElement, "username")
         Me.Domain = Me.GetAttributeValue(currentElement, "domain")
-        ' Credentials are read and written as plain attributes alongside the rest, so every copy
-        ' of this XML carries them.
-        Me.Password = Me.GetAttributeValue(currentElement, "password")
+        ' The password is read and written encrypted; a password stored as it is reads unchanged.
+        Me.Password = Functions.Password.DecryptData(Me.GetAttributeValue(currentElement, "password"))
         Me.Url = Me.GetAttributeValue(currentElement, "url")
 
     End Sub
@@ -149,7 +148,7 @@ Public Class DocumentStore
         Me.SetAttributeValue(currentElement, "type", CByte(Me.Type))
         Me.SetAttributeValue(currentElement, "username", Me.UserName)
         Me.SetAttributeValue(currentElement, "domain", Me.Domain)
-        Me.SetAttributeValue(currentElement, "password", Me.Password)
+        Me.SetAttributeValue(currentElement, "password", If(String.IsNullOrEmpty(Me.Password), Me.Password, Functions.Password.EncryptData(Me.Password)))
         Me.SetAttributeValue(currentElement, "url", Me.Url)
 
         Return currentElement
