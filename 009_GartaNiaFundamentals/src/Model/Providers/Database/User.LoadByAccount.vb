@@ -507,8 +507,9 @@ Partial Public Class User
       ' were made: password "abc" with salt "x9" is hashed as "abcx9".
       Dim passHashWithSalt As String = password & ObjectData.Salt
       ' A scrypt result here is final: a match returns the user and a mismatch returns Nothing,
-      ' and neither reaches the stored procedure check.
-      Dim valid = Encoder.Compare(passHashWithSalt, ObjectData.Password)
+      ' and neither reaches the stored procedure check. A temporary password matches only where
+      ' allowTemporaryPassword allows it.
+      Dim valid = Encoder.Compare(passHashWithSalt, ObjectData.Password) AndAlso (allowTemporaryPassword OrElse Not ObjectData.PasswordIsTemporary.GetValueOrDefault())
 
       If valid Then
         Return ObjectData
