@@ -585,6 +585,11 @@ Namespace Model.Providers.Database
                 Dim str As String = Value(Model.Setting.TypeSetting.AdminSetting, False)
                 If Value.Setting = Fundamentals.Model.Setting.SettingEnum.OSV_SMTPServiceUserPassword Then
                     str = Fundamentals.Functions.Password.EncryptData(str)
+                ElseIf Not String.IsNullOrEmpty(str) AndAlso Value.Setting = Fundamentals.Model.Setting.SettingEnum.ActiveDirectoryConfig_Password Then
+                    str = Fundamentals.Functions.Password.EncryptData(str)
+                ElseIf Not String.IsNullOrEmpty(str) AndAlso (Value.Setting = Fundamentals.Model.Setting.SettingEnum.OSV_SMTPPassword OrElse Value.Setting = Fundamentals.Model.Setting.SettingEnum.CPR_conseilIDS_UserPassword) Then
+                    ' The same cipher as ValidateSetting's decryption of these two settings.
+                    str = Model.LicenseManager.Installation.EncryptData(str, String.Empty)
                 End If
                 cmd.Parameters.Add("@SettingId", SqlDbType.Int).Value = Value.Setting
                 cmd.Parameters.Add("@Value", SqlDbType.NVarChar).Value = str
