@@ -85,14 +85,14 @@ Public Class WorkflowRuntime
                 Dim propertyValue As String = Convert.ToString(pi.GetValue(CurrentActivity.Workflow, Nothing))
 
                 Dim regPair As New Regex(WorkflowProperty.GetPattern(propertyTag))
-                text = regPair.Replace(text, propertyValue)
+                text = regPair.Replace(text, propertyValue.Replace("$", "$$"))
             End If
         Next
 
         ' Replace User-defined tags
         For Each workflowProperty As WorkflowProperty In GetWorkflowPropertyList()
             Dim regPair As New Regex(workflowProperty.GetTagPattern())
-            text = regPair.Replace(text, workflowProperty.GetTagValue())
+            text = regPair.Replace(text, workflowProperty.GetTagValue().Replace("$", "$$"))
         Next
 
         Return text
