@@ -16,7 +16,7 @@ Imports GartaNia.Functions
 <System.Workflow.ComponentModel.Compiler.ActivityValidatorAttribute(GetType(GartaniaActivityValidator))>
 Public Class ExternalProgramActivity
     Inherits AtomicActivity(Of ExternalProgramActivityData)
-    Private Const Key As String = "YOUR_ENCRYPTION_KEY"
+    Private Const Key As String = "<encryption-key>"
     Private Const FilePrefix As String = "temp_execute"
 
     Private Class ProgrammRunner
