@@ -1,7 +1,7 @@
 Imports GartaNia.Fundamentals.Enums
 Imports GartaNia.SharedControls
 
-' 005 and 027 GartaNia: condition rows that workflows evaluate, value parsing, barcode types.
+' 005 and 027 GartaNia: condition rows that workflows evaluate, value parsing, barcode types, icon names.
 Public Class FundamentalsTests
 
     <Fact>
@@ -35,6 +35,12 @@ Public Class FundamentalsTests
         Assert.Equal(MailRoomBarcodeType.Attachment, BarcodeTypeConverter.ConvertStringToBarcode("ATTACHMENT"))
         Assert.Equal(MailRoomBarcodeType.Envelope, BarcodeTypeConverter.ConvertStringToBarcode("box"))
         Assert.Equal(NodeType.FileFolder, Global.GartaNia.Converting.TableIdToNodeType(TableId.FileFolder))
+    End Sub
+
+    <Fact>
+    Public Sub EachLockedDocumentIconNamesItsOwnMobileIcon()
+        Assert.Equal("DocumentPowerPoint2007ShortCutLocked_32x32.png", Global.GartaNia.MobileIconAttribute.GetMobileIconName(Images.DocumentPowerPoint2007ShortCutLocked))
+        Assert.Equal("DocumentPowerPointLocked_32x32.png", Global.GartaNia.MobileIconAttribute.GetMobileIconName(Images.DocumentPowerPointLocked))
     End Sub
 
 End Class

@@ -786,10 +786,10 @@ Namespace Fundamentals.Enums
         AgendaItem
 
         ''' <summary>
-        ''' Explicit 488 while AgendaItem counts to 486, so 487 is unused. The run of locked icons
-        ''' that follows counts upward from here.
+        ''' Explicit 487, one past AgendaItem's 486. The run of locked icons that follows counts
+        ''' upward from here and ends at 518, just below DocumentPowerPointLocked = 519.
         ''' </summary>
-        <MobileIcon("AdobeInDesignDocument_ShortCutLocked_32x32.png")> AdobeInDesignDocument_ShortCutLocked = 488
+        <MobileIcon("AdobeInDesignDocument_ShortCutLocked_32x32.png")> AdobeInDesignDocument_ShortCutLocked = 487
         <MobileIcon("AdobeInDesignDocumentLocked_32x32.png")> AdobeInDesignDocumentLocked
         <MobileIcon("AttachmentLocked_16x16.png")> AttachmentLocked
         <MobileIcon("Autocad_ShortCutLocked_32x32.gif")> Autocad_ShortCutLocked
