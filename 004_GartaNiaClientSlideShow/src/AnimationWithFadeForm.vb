@@ -201,7 +201,9 @@ Public Class AnimationWithFadeForm
             ' Returns when the timer tick finishes the fade, or when Stop sets the event so a
             ' cancel isn't stuck waiting.
             FinishEvent.WaitOne()
-            RenderImage(CurrentIndex, items)
+            ' The image is swapped on the UI thread, so OnPaint never draws one that is being
+            ' disposed.
+            Invoke(New Action(Of Integer, List(Of SlideShowItem))(AddressOf RenderImage), CurrentIndex, items)
 
 
             If m_Cancel = True Then Exit While
