@@ -376,11 +376,11 @@ Partial Public Class ImportEMail
                 Dim emailItem As OutlookDocumentEmail = DocList.ChildItems(i)
 
                 If Not emailItem.ComposePdfObject Is Nothing Then
-                    For Each item In emailItem.ComposePdfObject.OutputItems
-                        Dim currentItem As GartaNia.Client.ComposePdf.ComposePdfOutputItem = item
+                    For k As Integer = 0 To emailItem.ComposePdfObject.OutputItems.Count - 1
+                        Dim currentItem As GartaNia.Client.ComposePdf.ComposePdfOutputItem = emailItem.ComposePdfObject.OutputItems(k)
                         If currentItem.IsAddedToGlobalPdfObject Then
                             Dim globalPdfOutputItem As GartaNia.Client.ComposePdf.ComposePdfOutputItem = GlobalComposePdfObject.OutputItems.Where(Function(a) a.Id = currentItem.Id).FirstOrDefault
-                            If Not globalPdfOutputItem Is Nothing Then currentItem = globalPdfOutputItem.Clone
+                            If Not globalPdfOutputItem Is Nothing Then emailItem.ComposePdfObject.OutputItems(k) = globalPdfOutputItem.Clone
                         End If
                     Next
 
