@@ -169,6 +169,8 @@ Namespace UserInterface.Forms
                             job = Enums.Job.Save_Documents_To_PDF_Contact_Desc
                         Case Enums.Job.Send_Document_To_Email_Desc_Advanced
                             job = Enums.Job.Send_Documents_To_Email_Desc_Advanced
+                        Case Else
+                            job = documentJob
                     End Select
                 Else
                     job = documentJob
