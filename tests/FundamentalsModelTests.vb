@@ -276,4 +276,25 @@ Public Class FundamentalsModelTests
         Assert.Equal("Old-Pass", read.Password)
     End Sub
 
+    ' A text's active-version tag takes the document's active version, not its number.
+    <Fact>
+    Public Sub ActiveVersionTagTakesTheActiveVersion()
+        Dim url = Loopback.Serve(1, Function(request) New Loopback.Reply With {.Body = Text.Encoding.UTF8.GetBytes("{""d"":""<list/>""}")})
+        Dim previous = Global.GartaNia.ApplicationContext.CurrentWebServer
+        Dim previousCustom = Global.GartaNia.ApplicationContext.CurrentCustomWebServer
+        Global.GartaNia.ApplicationContext.CreateWebServerApplicationContext(url, url)
+        Try
+            Dim provider = Model.Providers.WebService.Provider.Create(Model.Session.WebServiceSession.Create())
+            Dim document = Model.Document.Create(provider)
+            document.Number = "D-17"
+            document.ActiveVersion = Model.DocumentVersion.Create(provider)
+            document.ActiveVersion.MajorVersion = 2
+            document.ActiveVersion.MinorVersion = 1
+            Assert.Equal("Version 2.1", Global.GartaNia.Fundamentals.Functions.CustomData.ReplaceTagsWithCustomDataValues(provider, "Version [DocumentActiveVersionNo]", document))
+        Finally
+            Global.GartaNia.ApplicationContext.CurrentWebServer = previous
+            Global.GartaNia.ApplicationContext.CurrentCustomWebServer = previousCustom
+        End Try
+    End Sub
+
 End Class

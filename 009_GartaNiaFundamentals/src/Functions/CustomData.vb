@@ -158,7 +158,7 @@ Public Class CustomData
 
                         Case Enums.Designer.BuiltInField.DocumentActiveVersionNo.ToString.ToLower
                             If currentDocument IsNot Nothing Then
-                                stringWithTags = stringWithTags.Replace(fullfield, currentDocument.Number)
+                                stringWithTags = stringWithTags.Replace(fullfield, currentDocument.ActiveVersion.Version)
                             End If
 
                         Case Enums.Designer.BuiltInField.DocumentPublished.ToString.ToLower
