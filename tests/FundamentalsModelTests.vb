@@ -297,4 +297,16 @@ Public Class FundamentalsModelTests
         End Try
     End Sub
 
+    ' A shipment's attachments travel in its XML and are read back.
+    <Fact>
+    Public Sub ShipmentAttachmentsSurviveItsXml()
+        Dim provider = Model.Providers.WebService.Provider.Create(Model.Session.WebServiceSession.Create())
+        Dim shipment As New Model.DigitalPost.Shipment(provider)
+        shipment.Attachments.Add(New Model.DigitalPost.Attachment(provider) With {.Title = "Annex", .Extension = ".pdf"})
+        Dim document As New System.Xml.XmlDocument()
+        document.AppendChild(document.CreateElement("shipments"))
+        Dim read = Model.DigitalPost.Shipment.FromXml(provider, shipment.ToXml(document.DocumentElement))
+        Assert.Equal("Annex", Assert.Single(read.Attachments).Title)
+    End Sub
+
 End Class

@@ -341,7 +341,7 @@ Namespace Model.DigitalPost
             If currentElement.HasAttribute("dA") Then newObject.DistributionOutputAction = GetInteger(currentElement, "dA")
             If currentElement.HasAttribute("dVId") Then newObject.DocumentVersionId = GetInteger(currentElement, "dVId")
             If currentElement.HasAttribute("r") Then newObject.Messages = GartaNiaObjectList(Of Message).FromXmlString(provider.DigitalPostMessage, GetString(currentElement, "r"))
-            If currentElement.HasAttribute("attachments") Then newObject.Attachments = GartaNiaObjectList(Of Attachment).FromXmlString(provider.DigitalPostAttachment, GetString(currentElement, "attachments"))
+            If currentElement("attachments") IsNot Nothing Then newObject.Attachments = GartaNiaObjectList(Of Attachment).FromXml(provider.DigitalPostAttachment, currentElement, "attachments")
             If currentElement.HasAttribute("cRId") Then newObject.CommonReportId = GetInteger(currentElement, "cRId")
             If currentElement.HasAttribute("eRId") Then newObject.ErrorReportId = GetInteger(currentElement, "eRId")
             If currentElement.HasAttribute("pRId") Then newObject.PrintedReportId = GetInteger(currentElement, "pRId")
