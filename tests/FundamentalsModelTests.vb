@@ -309,4 +309,14 @@ Public Class FundamentalsModelTests
         Assert.Equal("Annex", Assert.Single(read.Attachments).Title)
     End Sub
 
+    ' An HTML mail body whose closing tags sit on lines of their own takes the error block once.
+    <Fact>
+    Public Sub ErrorMessageGoesOnceIntoAnHtmlBody()
+        Dim message = Model.Email.EmailMessage.Create(Model.Providers.WebService.Provider.Create(Model.Session.WebServiceSession.Create()))
+        message.IsBodyHtml = True
+        message.Body = "<html><body>Hi" & vbCrLf & "</body>" & vbCrLf & "</html>" & vbCrLf
+        message.AppendErrorMessage("Send failed")
+        Assert.Equal("<html><body>Hi" & vbCrLf & "<div style='color:red'><br/>------------------------------<br/>Send failed</div></body>" & vbCrLf & "</html>" & vbCrLf, message.Body)
+    End Sub
+
 End Class

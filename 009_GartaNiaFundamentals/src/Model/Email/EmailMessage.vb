@@ -536,9 +536,9 @@ Namespace Model.Email
         ' Inserts the red block with zero-width matches: before each "</body>"; failing that,
         ' before "</html>" when no "</body>" precedes it; failing both, at the end of the text.
         ' Example: "<html><body>Hi</body></html>" becomes "<html><body>Hi<div
-        ' ...>...</div></body></html>". Matching is case-sensitive, and without Singleline the "."
-        ' stops at line breaks, so the lookbehinds only see the current line.
-        Me.Body = System.Text.RegularExpressions.Regex.Replace(Me.Body, "(?=\<\/body\>)|(?<!\<\/body\>.*)(?=\<\/html\>)|(?<!\<\/body\>.*)(?<!\<\/html\>.*)$", joint)
+        ' ...>...</div></body></html>". Matching is case-sensitive, and with Singleline the "."
+        ' crosses line breaks, so the lookbehinds see the whole text before the match.
+        Me.Body = System.Text.RegularExpressions.Regex.Replace(Me.Body, "(?=\<\/body\>)|(?<!\<\/body\>.*)(?=\<\/html\>)|(?<!\<\/body\>.*)(?<!\<\/html\>.*)\z", joint, System.Text.RegularExpressions.RegexOptions.Singleline)
       Else
         ' Plain-text bodies get the separator and the message after two line breaks, with no
         ' search for a closing tag.
