@@ -276,4 +276,47 @@ Public Class FundamentalsModelTests
         Assert.Equal("Old-Pass", read.Password)
     End Sub
 
+    ' A text's active-version tag takes the document's active version, not its number.
+    <Fact>
+    Public Sub ActiveVersionTagTakesTheActiveVersion()
+        Dim url = Loopback.Serve(1, Function(request) New Loopback.Reply With {.Body = Text.Encoding.UTF8.GetBytes("{""d"":""<list/>""}")})
+        Dim previous = Global.GartaNia.ApplicationContext.CurrentWebServer
+        Dim previousCustom = Global.GartaNia.ApplicationContext.CurrentCustomWebServer
+        Global.GartaNia.ApplicationContext.CreateWebServerApplicationContext(url, url)
+        Try
+            Dim provider = Model.Providers.WebService.Provider.Create(Model.Session.WebServiceSession.Create())
+            Dim document = Model.Document.Create(provider)
+            document.Number = "D-17"
+            document.ActiveVersion = Model.DocumentVersion.Create(provider)
+            document.ActiveVersion.MajorVersion = 2
+            document.ActiveVersion.MinorVersion = 1
+            Assert.Equal("Version 2.1", Global.GartaNia.Fundamentals.Functions.CustomData.ReplaceTagsWithCustomDataValues(provider, "Version [DocumentActiveVersionNo]", document))
+        Finally
+            Global.GartaNia.ApplicationContext.CurrentWebServer = previous
+            Global.GartaNia.ApplicationContext.CurrentCustomWebServer = previousCustom
+        End Try
+    End Sub
+
+    ' A shipment's attachments travel in its XML and are read back.
+    <Fact>
+    Public Sub ShipmentAttachmentsSurviveItsXml()
+        Dim provider = Model.Providers.WebService.Provider.Create(Model.Session.WebServiceSession.Create())
+        Dim shipment As New Model.DigitalPost.Shipment(provider)
+        shipment.Attachments.Add(New Model.DigitalPost.Attachment(provider) With {.Title = "Annex", .Extension = ".pdf"})
+        Dim document As New System.Xml.XmlDocument()
+        document.AppendChild(document.CreateElement("shipments"))
+        Dim read = Model.DigitalPost.Shipment.FromXml(provider, shipment.ToXml(document.DocumentElement))
+        Assert.Equal("Annex", Assert.Single(read.Attachments).Title)
+    End Sub
+
+    ' An HTML mail body whose closing tags sit on lines of their own takes the error block once.
+    <Fact>
+    Public Sub ErrorMessageGoesOnceIntoAnHtmlBody()
+        Dim message = Model.Email.EmailMessage.Create(Model.Providers.WebService.Provider.Create(Model.Session.WebServiceSession.Create()))
+        message.IsBodyHtml = True
+        message.Body = "<html><body>Hi" & vbCrLf & "</body>" & vbCrLf & "</html>" & vbCrLf
+        message.AppendErrorMessage("Send failed")
+        Assert.Equal("<html><body>Hi" & vbCrLf & "<div style='color:red'><br/>------------------------------<br/>Send failed</div></body>" & vbCrLf & "</html>" & vbCrLf, message.Body)
+    End Sub
+
 End Class
