@@ -276,4 +276,12 @@ Public Class FundamentalsModelTests
         Assert.Equal("Old-Pass", read.Password)
     End Sub
 
+    ' The log keeps a logged exception's source as its number and reads it back by that number:
+    ' the mail room import service and the workflow host each come back as themselves.
+    <Fact>
+    Public Sub LoggedSourcesReadBackAsThemselves()
+        Dim sources = {Model.Log.ExceptionType.MailRoomImportService, Model.Log.ExceptionType.WFHost}
+        Assert.Equal({"MailRoomImportService", "WFHost"}, sources.Select(Function(s) CType(CInt(s), Model.Log.ExceptionType).ToString()))
+    End Sub
+
 End Class

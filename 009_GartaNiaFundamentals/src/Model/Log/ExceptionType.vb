@@ -24,7 +24,8 @@ Namespace Model.Log
         AutomaticDiscardingService = 18
         VideoConvertorService = 19
         MailRoomImportService = 20
-        WFHost = 20
+        ' Numbered after the last value, as 20 stays with MailRoomImportService.
+        WFHost = 51
         WFStudio = 21
         DocumentStore = 22
         TIFFCreation = 23
