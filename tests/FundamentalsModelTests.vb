@@ -284,4 +284,18 @@ Public Class FundamentalsModelTests
         Assert.Equal({"MailRoomImportService", "WFHost"}, sources.Select(Function(s) CType(CInt(s), Model.Log.ExceptionType).ToString()))
     End Sub
 
+    ' A drop-down button saved with its child items loads with them.
+    <Fact>
+    Public Sub DropDownButtonKeepsItsChildItemsThroughItsXml()
+        Dim provider = Model.Providers.WebService.Provider.Create(Model.Session.WebServiceSession.Create())
+        Dim button = Model.Menu.ToolStripDropDownButton.Create(provider)
+        Dim child = Model.Menu.ToolStripMenuItem.Create(provider)
+        child.Text = "Open"
+        button.Items = New Model.GartaNiaObjectList(Of Model.Menu.ToolStripMenuItem) From {child}
+        Dim written As New Xml.XmlDocument()
+        written.LoadXml("<toolStrip />")
+        Dim read = Model.Menu.ToolStripItem.FromXml(provider, button.ToXml(written.DocumentElement))
+        Assert.Equal("Open", Assert.IsType(Of Model.Menu.ToolStripDropDownButton)(read).Items.Single().Text)
+    End Sub
+
 End Class

@@ -195,6 +195,14 @@ Namespace Model.Menu
       item.Image = DirectCast(GetInteger(currentElement, "image"), Fundamentals.Enums.Images)
       item.ToolTip = GetString(currentElement, "toolTip")
 
+      If TypeOf item Is ToolStripDropDownButton AndAlso currentElement.Item("items") IsNot Nothing Then
+        'Load child items
+        DirectCast(item, ToolStripDropDownButton).Items = New GartaNiaObjectList(Of ToolStripMenuItem)
+        For Each child As XmlElement In currentElement.Item("items").ChildNodes
+          DirectCast(item, ToolStripDropDownButton).Items.Add(DirectCast(FromXml(provider, child), ToolStripMenuItem))
+        Next
+      End If
+
       Return item
     End Function
 #End Region
