@@ -298,4 +298,13 @@ Public Class FundamentalsModelTests
         Assert.Equal("Open", Assert.IsType(Of Model.Menu.ToolStripDropDownButton)(read).Items.Single().Text)
     End Sub
 
+    ' A document flow folder node from its factory shows the icon of its folder type.
+    <Fact>
+    Public Sub DocumentFlowFolderNodeShowsItsFolderTypesIcon()
+        Dim provider = Model.Providers.WebService.Provider.Create(Model.Session.WebServiceSession.Create())
+        Dim node As Object = Model.Nodes.DocumentFlowFolderNode.Create(provider)
+        node.FolderType = Model.Notification.DocumentFlowFolder.FolderTypes.Completed
+        Assert.Equal(Images.CompletedDocumentFlow, CType(node.Image, Images))
+    End Sub
+
 End Class

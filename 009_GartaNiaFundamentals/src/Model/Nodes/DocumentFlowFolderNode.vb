@@ -67,11 +67,11 @@ Namespace Model.Nodes
         ''' <summary>
         ''' A missing provider throws before any node is built.
         ''' </summary>
-        Public Shared Function Create(ByVal provider As Provider) As NotificationFolderNode
+        Public Shared Function Create(ByVal provider As Provider) As DocumentFlowFolderNode
             If provider Is Nothing Then
                 Throw New ArgumentNullException("provider")
             End If
-            Return New NotificationFolderNode(provider)
+            Return New DocumentFlowFolderNode(provider)
         End Function
 #End Region
 
