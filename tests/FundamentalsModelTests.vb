@@ -307,4 +307,14 @@ Public Class FundamentalsModelTests
         Assert.Equal(Images.CompletedDocumentFlow, CType(node.Image, Images))
     End Sub
 
+    ' An organizational function from its factory is saved and read back as an organizational one.
+    <Fact>
+    Public Sub OrganizationalFunctionReadsBackAsOrganizational()
+        Dim provider = Model.Providers.WebService.Provider.Create(Model.Session.WebServiceSession.Create())
+        Dim written As New Xml.XmlDocument()
+        written.LoadXml("<functions />")
+        Dim element = Model.Permission.OrganizationalFunction.Create(provider, Enums.Function.Document_View).ToXml(written.DocumentElement)
+        Assert.IsType(Of Model.Permission.OrganizationalFunction)(Model.Permission.[Function].FromXml(provider, element))
+    End Sub
+
 End Class

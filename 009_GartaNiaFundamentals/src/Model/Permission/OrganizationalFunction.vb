@@ -39,11 +39,11 @@ Public NotInheritable Class OrganizationalFunction
     ''' OrganizationalFunction.Create binds here while [Function].Create binds to the base. A null
     ''' provider is rejected before any object is built.
     ''' </summary>
-    Public Shared Shadows Function Create(provider As Provider, functionId As Enums.Function) As AdministrativeFunction
+    Public Shared Shadows Function Create(provider As Provider, functionId As Enums.Function) As OrganizationalFunction
         If provider Is Nothing Then
             Throw New ArgumentNullException("provider")
         End If
-        Return New AdministrativeFunction(provider, functionId)
+        Return New OrganizationalFunction(provider, functionId)
     End Function
 
 #Region "LoadAllFunctions"
