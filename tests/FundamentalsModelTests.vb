@@ -319,4 +319,45 @@ Public Class FundamentalsModelTests
         Assert.Equal("<html><body>Hi" & vbCrLf & "<div style='color:red'><br/>------------------------------<br/>Send failed</div></body>" & vbCrLf & "</html>" & vbCrLf, message.Body)
     End Sub
 
+    ' The log keeps a logged exception's source as its number and reads it back by that number:
+    ' the mail room import service and the workflow host each come back as themselves.
+    <Fact>
+    Public Sub LoggedSourcesReadBackAsThemselves()
+        Dim sources = {Model.Log.ExceptionType.MailRoomImportService, Model.Log.ExceptionType.WFHost}
+        Assert.Equal({"MailRoomImportService", "WFHost"}, sources.Select(Function(s) CType(CInt(s), Model.Log.ExceptionType).ToString()))
+    End Sub
+
+    ' A drop-down button saved with its child items loads with them.
+    <Fact>
+    Public Sub DropDownButtonKeepsItsChildItemsThroughItsXml()
+        Dim provider = Model.Providers.WebService.Provider.Create(Model.Session.WebServiceSession.Create())
+        Dim button = Model.Menu.ToolStripDropDownButton.Create(provider)
+        Dim child = Model.Menu.ToolStripMenuItem.Create(provider)
+        child.Text = "Open"
+        button.Items = New Model.GartaNiaObjectList(Of Model.Menu.ToolStripMenuItem) From {child}
+        Dim written As New Xml.XmlDocument()
+        written.LoadXml("<toolStrip />")
+        Dim read = Model.Menu.ToolStripItem.FromXml(provider, button.ToXml(written.DocumentElement))
+        Assert.Equal("Open", Assert.IsType(Of Model.Menu.ToolStripDropDownButton)(read).Items.Single().Text)
+    End Sub
+
+    ' A document flow folder node from its factory shows the icon of its folder type.
+    <Fact>
+    Public Sub DocumentFlowFolderNodeShowsItsFolderTypesIcon()
+        Dim provider = Model.Providers.WebService.Provider.Create(Model.Session.WebServiceSession.Create())
+        Dim node As Object = Model.Nodes.DocumentFlowFolderNode.Create(provider)
+        node.FolderType = Model.Notification.DocumentFlowFolder.FolderTypes.Completed
+        Assert.Equal(Images.CompletedDocumentFlow, CType(node.Image, Images))
+    End Sub
+
+    ' An organizational function from its factory is saved and read back as an organizational one.
+    <Fact>
+    Public Sub OrganizationalFunctionReadsBackAsOrganizational()
+        Dim provider = Model.Providers.WebService.Provider.Create(Model.Session.WebServiceSession.Create())
+        Dim written As New Xml.XmlDocument()
+        written.LoadXml("<functions />")
+        Dim element = Model.Permission.OrganizationalFunction.Create(provider, Enums.Function.Document_View).ToXml(written.DocumentElement)
+        Assert.IsType(Of Model.Permission.OrganizationalFunction)(Model.Permission.[Function].FromXml(provider, element))
+    End Sub
+
 End Class
