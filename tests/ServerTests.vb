@@ -75,6 +75,21 @@ Public Class ServerTests
     End Sub
 
     ''' <summary>
+    ''' The grouped view of the workflow activity log, once chosen, is still on when the saved
+    ''' application preferences are loaded again.
+    ''' </summary>
+    <Fact>
+    Public Sub GroupedActivityLogViewSurvivesTheSavedPreferences()
+        Dim provider = Providers.WebService.Provider.Create(Session.WebServiceSession.Create())
+        Users.User.LoadByPassword(provider, "demo", "demo", "")
+        Dim application = Preferences.ApplicationUserPreferences.Create(provider, 1280, 900)
+        application.WorkflowActivityLogGroupedViewEnabled = True
+        Dim id = application.Save()
+        Dim saved = Preferences.UserPreferences.LoadAllByUserId(provider, provider.UserId)(Preferences.UserPreferencesEnum.ApplicationPreferences).First(Function(p) p.Id = id)
+        Assert.True(CType(saved, Preferences.ApplicationUserPreferences).WorkflowActivityLogGroupedViewEnabled)
+    End Sub
+
+    ''' <summary>
     ''' The CVR register's address, account and password (703-705), stored nowhere yet: each loads
     ''' as its default of the class the register's reader casts it to, is saved and reads back.
     ''' </summary>

@@ -1412,6 +1412,7 @@ Namespace Model.Preferences
 
       SetAttribute(node, "checkInLastUsersChoice", CInt(Me.CheckInLastUsersChoice))
       SetAttribute(node, "uploadNewVersionInLastUsersChoice", CInt(Me.UploadNewVersionInLastUsersChoice))
+      SetAttribute(node, "workflowActivityLogGroupedViewEnabled", Me.WorkflowActivityLogGroupedViewEnabled)
 
       SetAttribute(node, "slideShowTimerInterval", Me.SlideShowTimerInterval)
       SetAttribute(node, "slideShowType", CInt(Me.SlideShowType))
