@@ -75,6 +75,27 @@ Public Class ServerTests
     End Sub
 
     ''' <summary>
+    ''' Search preferences saved without values leave a bar code field's values out of the stored
+    ''' record, and the search in hand keeps them.
+    ''' </summary>
+    <Fact>
+    Public Sub SearchPreferencesSavedWithoutValuesLeaveOutABarCodeFieldsValues()
+        Dim provider = Providers.WebService.Provider.Create(Session.WebServiceSession.Create())
+        Users.User.LoadByPassword(provider, "demo", "demo", "")
+        Dim search = Preferences.SearchUserPreferences.Create(provider)
+        Dim barCode As New MetaForms.Field(provider, Designer.BaseFieldType.BarCode)
+        barCode.Values.Add(New MetaForms.Value(provider, 1, "5701234567890"))
+        Dim filter = SearchFilter.SearchFilterMetaForms.Create(provider)
+        filter.FieldDictionary.Add(barCode, Nothing)
+        search.SearchFilters.Add(filter, True)
+        Dim id = search.SaveWithoutValuesAndSettings()
+        Dim saved = Preferences.UserPreferences.LoadAllByUserId(provider, provider.UserId)(Preferences.UserPreferencesEnum.SearchPreferences).First(Function(p) p.Id = id)
+        Assert.Contains("<Field ", saved.Xml)
+        Assert.DoesNotContain("5701234567890", saved.Xml)
+        Assert.Single(barCode.Values)
+    End Sub
+
+    ''' <summary>
     ''' The grouped view of the workflow activity log, once chosen, is still on when the saved
     ''' application preferences are loaded again.
     ''' </summary>

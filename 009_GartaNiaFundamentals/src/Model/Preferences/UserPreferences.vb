@@ -96,6 +96,9 @@ Namespace Model.Preferences
         Public Function SaveWithoutValuesAndSettings() As Integer
             If Type = UserPreferencesEnum.SearchPreferences Then
                 Dim prefs As SearchUserPreferences = CType(Me.Clone(), SearchUserPreferences)
+                ' The clone shares its filters and fields with this instance, so each cleared field
+                ' is kept here with a copy that gives its values and properties back after the save.
+                Dim clearedFields As New List(Of KeyValuePair(Of Field, Field))
 
                 For iSearchFilter As Integer = 0 To prefs.SearchFilters.Count - 1
                     Dim searchFilter As SearchFilterItem = prefs.SearchFilters.Keys(iSearchFilter)
@@ -105,9 +108,10 @@ Namespace Model.Preferences
 
                         If searchFilterMetaforms.FieldDictionary IsNot Nothing AndAlso searchFilterMetaforms.FieldDictionary.Count > 0 Then
                             Dim firstField As Field = searchFilterMetaforms.FieldDictionary.Keys(0)
-                            firstField = CType(firstField.Clone, Field)
+                            Dim keptField As Field = CType(firstField.Clone, Field)
 
                             If FieldsDontSaveValuesProperties.Contains(firstField.Type) Then
+                                clearedFields.Add(New KeyValuePair(Of Field, Field)(firstField, keptField))
                                 firstField.Values = Nothing
                                 firstField.Properties = Nothing
                             End If
@@ -115,7 +119,16 @@ Namespace Model.Preferences
                     End If
                 Next
 
-                Dim newId As Integer = Save(Me.Provider, CType(prefs, UserPreferences))
+                Dim newId As Integer
+                Try
+                    newId = Save(Me.Provider, CType(prefs, UserPreferences))
+                Finally
+                    ' Backwards, so a field met in two filters gets back what it held before the first.
+                    For iCleared As Integer = clearedFields.Count - 1 To 0 Step -1
+                        clearedFields(iCleared).Key.Values = clearedFields(iCleared).Value.Values
+                        clearedFields(iCleared).Key.Properties = clearedFields(iCleared).Value.Properties
+                    Next
+                End Try
 
                 If newId > 0 And Me.Id <> newId Then
                     Me.Id = newId
