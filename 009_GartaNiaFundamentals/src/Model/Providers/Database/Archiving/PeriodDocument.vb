@@ -125,9 +125,9 @@ Namespace Model.Providers.Database.Archiving
 
 			com.Parameters.Add("@QueueId", SqlDbType.Int).Value = queueId
 			com.Parameters.Add("@Status", SqlDbType.Int).Value = status
-			' DocumentsXml is declared with a size of 2000 characters, the same as the image path
-			' in SaveImagePath.
-			com.Parameters.Add("@DocumentsXml", SqlDbType.NVarChar, 2000).Value = documentsXml
+			' DocumentsXml is declared without a size limit (-1), so a long list of documents is sent
+			' whole.
+			com.Parameters.Add("@DocumentsXml", SqlDbType.NVarChar, -1).Value = documentsXml
 			com.CommandType = CommandType.StoredProcedure
 
 			Try
