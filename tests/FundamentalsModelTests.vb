@@ -276,4 +276,88 @@ Public Class FundamentalsModelTests
         Assert.Equal("Old-Pass", read.Password)
     End Sub
 
+    ' A text's active-version tag takes the document's active version, not its number.
+    <Fact>
+    Public Sub ActiveVersionTagTakesTheActiveVersion()
+        Dim url = Loopback.Serve(1, Function(request) New Loopback.Reply With {.Body = Text.Encoding.UTF8.GetBytes("{""d"":""<list/>""}")})
+        Dim previous = Global.GartaNia.ApplicationContext.CurrentWebServer
+        Dim previousCustom = Global.GartaNia.ApplicationContext.CurrentCustomWebServer
+        Global.GartaNia.ApplicationContext.CreateWebServerApplicationContext(url, url)
+        Try
+            Dim provider = Model.Providers.WebService.Provider.Create(Model.Session.WebServiceSession.Create())
+            Dim document = Model.Document.Create(provider)
+            document.Number = "D-17"
+            document.ActiveVersion = Model.DocumentVersion.Create(provider)
+            document.ActiveVersion.MajorVersion = 2
+            document.ActiveVersion.MinorVersion = 1
+            Assert.Equal("Version 2.1", Global.GartaNia.Fundamentals.Functions.CustomData.ReplaceTagsWithCustomDataValues(provider, "Version [DocumentActiveVersionNo]", document))
+        Finally
+            Global.GartaNia.ApplicationContext.CurrentWebServer = previous
+            Global.GartaNia.ApplicationContext.CurrentCustomWebServer = previousCustom
+        End Try
+    End Sub
+
+    ' A shipment's attachments travel in its XML and are read back.
+    <Fact>
+    Public Sub ShipmentAttachmentsSurviveItsXml()
+        Dim provider = Model.Providers.WebService.Provider.Create(Model.Session.WebServiceSession.Create())
+        Dim shipment As New Model.DigitalPost.Shipment(provider)
+        shipment.Attachments.Add(New Model.DigitalPost.Attachment(provider) With {.Title = "Annex", .Extension = ".pdf"})
+        Dim document As New System.Xml.XmlDocument()
+        document.AppendChild(document.CreateElement("shipments"))
+        Dim read = Model.DigitalPost.Shipment.FromXml(provider, shipment.ToXml(document.DocumentElement))
+        Assert.Equal("Annex", Assert.Single(read.Attachments).Title)
+    End Sub
+
+    ' An HTML mail body whose closing tags sit on lines of their own takes the error block once.
+    <Fact>
+    Public Sub ErrorMessageGoesOnceIntoAnHtmlBody()
+        Dim message = Model.Email.EmailMessage.Create(Model.Providers.WebService.Provider.Create(Model.Session.WebServiceSession.Create()))
+        message.IsBodyHtml = True
+        message.Body = "<html><body>Hi" & vbCrLf & "</body>" & vbCrLf & "</html>" & vbCrLf
+        message.AppendErrorMessage("Send failed")
+        Assert.Equal("<html><body>Hi" & vbCrLf & "<div style='color:red'><br/>------------------------------<br/>Send failed</div></body>" & vbCrLf & "</html>" & vbCrLf, message.Body)
+    End Sub
+
+    ' The log keeps a logged exception's source as its number and reads it back by that number:
+    ' the mail room import service and the workflow host each come back as themselves.
+    <Fact>
+    Public Sub LoggedSourcesReadBackAsThemselves()
+        Dim sources = {Model.Log.ExceptionType.MailRoomImportService, Model.Log.ExceptionType.WFHost}
+        Assert.Equal({"MailRoomImportService", "WFHost"}, sources.Select(Function(s) CType(CInt(s), Model.Log.ExceptionType).ToString()))
+    End Sub
+
+    ' A drop-down button saved with its child items loads with them.
+    <Fact>
+    Public Sub DropDownButtonKeepsItsChildItemsThroughItsXml()
+        Dim provider = Model.Providers.WebService.Provider.Create(Model.Session.WebServiceSession.Create())
+        Dim button = Model.Menu.ToolStripDropDownButton.Create(provider)
+        Dim child = Model.Menu.ToolStripMenuItem.Create(provider)
+        child.Text = "Open"
+        button.Items = New Model.GartaNiaObjectList(Of Model.Menu.ToolStripMenuItem) From {child}
+        Dim written As New Xml.XmlDocument()
+        written.LoadXml("<toolStrip />")
+        Dim read = Model.Menu.ToolStripItem.FromXml(provider, button.ToXml(written.DocumentElement))
+        Assert.Equal("Open", Assert.IsType(Of Model.Menu.ToolStripDropDownButton)(read).Items.Single().Text)
+    End Sub
+
+    ' A document flow folder node from its factory shows the icon of its folder type.
+    <Fact>
+    Public Sub DocumentFlowFolderNodeShowsItsFolderTypesIcon()
+        Dim provider = Model.Providers.WebService.Provider.Create(Model.Session.WebServiceSession.Create())
+        Dim node As Object = Model.Nodes.DocumentFlowFolderNode.Create(provider)
+        node.FolderType = Model.Notification.DocumentFlowFolder.FolderTypes.Completed
+        Assert.Equal(Images.CompletedDocumentFlow, CType(node.Image, Images))
+    End Sub
+
+    ' An organizational function from its factory is saved and read back as an organizational one.
+    <Fact>
+    Public Sub OrganizationalFunctionReadsBackAsOrganizational()
+        Dim provider = Model.Providers.WebService.Provider.Create(Model.Session.WebServiceSession.Create())
+        Dim written As New Xml.XmlDocument()
+        written.LoadXml("<functions />")
+        Dim element = Model.Permission.OrganizationalFunction.Create(provider, Enums.Function.Document_View).ToXml(written.DocumentElement)
+        Assert.IsType(Of Model.Permission.OrganizationalFunction)(Model.Permission.[Function].FromXml(provider, element))
+    End Sub
+
 End Class
