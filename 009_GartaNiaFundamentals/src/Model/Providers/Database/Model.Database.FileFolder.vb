@@ -759,8 +759,10 @@ Namespace Model.Providers.Database
                 Else
                     ' An existing folder is changed only at the last segment. This happens only
                     ' when enforceFolderType is set, the folder has no files or documents, and its
-                    ' Type differs. Intermediate folders are never altered.
+                    ' Type differs. Intermediate folders are never altered. The name lookup does not
+                    ' read HasFilesOrDocuments, so the folder is loaded in full before the check.
                     If i = pList.Length - 1 Then
+                        If enforceFolderType Then dr = GartaNia.Fundamentals.Model.FileFolder.LoadById(Me.Provider, dr.Id, False)
                         ' emailtype kann nur verändert werden, da das feld leer ist und der benutzer diese anlegt
                         If enforceFolderType AndAlso dr.HasFilesOrDocuments = False Then
                             ' wenn es ein Root-Folder ist, der einen Doc/Email hat kann der Typen nicht mehr verändert werden
