@@ -585,7 +585,7 @@ Namespace Model.Providers.Database
 #Region "Check Out"
         ''' <summary>
         ''' Runs the same Document_CheckOut call as SaveCheckOutInfo, with the same three
-        ''' parameters.
+        ''' parameters, and returns the document as loaded after it.
         ''' </summary>
         Public Overrides Function CheckOut(documentId As Integer, userId As Integer, checkOutPath As String, cultureInfo As String, entryData As String, homeDirectoryPath As String) As Fundamentals.Model.Document
 
@@ -609,7 +609,7 @@ Namespace Model.Providers.Database
                 cn.Close()
                 cn.Dispose()
             End Try
-
+            Return LoadById(documentId, False)
         End Function
         ''' <summary>
         ''' Sends the same procedure and parameters as CheckOut but does not return a document.
