@@ -710,6 +710,8 @@ Partial Public Class Document : Inherits GartaNia.Fundamentals.Model.Providers.D
 		Finally
 			connection.Close()
 		End Try
+		' No per-document result is read back, so the dictionary comes back empty.
+		Return New GartaNiaDictionary(Of Integer, String)
 	End Function
 
 #End Region

@@ -34,6 +34,8 @@ Partial Public Class Document
     Finally
       cn.Close()
     End Try
+    ' No per-document result is read back, so the dictionary comes back empty.
+    Return New GartaNiaDictionary(Of Integer, String)
   End Function
 
   Public Overrides Function LoadThumbnailsAndPreviews(documentId As Integer) As GartaNiaDictionary(Of String, Byte())
