@@ -277,8 +277,8 @@ Namespace Model.Providers.Database
             Dim ObjectList As New GartaNiaObjectList(Of Model.DocumentFlow)
             Dim dr As DocumentFlowLoadAll = Nothing
             Try
-                ' The filter is run for Me.Provider.UserId.
-                dr = New DocumentFlowLoadAll(DocumentFlowLoadAll_DR(filterType, Me.Provider.UserId))
+                ' The filter is run for the given userId.
+                dr = New DocumentFlowLoadAll(DocumentFlowLoadAll_DR(filterType, userId))
                 While dr.Read
                     Dim ObjectData As New Model.DocumentFlow(Provider)
                     Me.FillProperties(ObjectData, dr)
