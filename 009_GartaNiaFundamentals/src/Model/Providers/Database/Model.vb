@@ -197,10 +197,6 @@ Namespace Model.Providers.Database
             End Try
             Return objectData
         End Function
-        ''' <summary>
-        ''' Only five columns are copied here. The custom-field properties keep whatever values
-        ''' Create gave them, unlike the LoadAll overload.
-        ''' </summary>
         Private Sub FillProperties(objectData As GartaNia.Fundamentals.Model.DocumentBox.CaseArchiveMapping, dr As CaseArchiveMapping_LoadById)
             ' VB names are case-insensitive, so dr.id and the wrapper's id property name the same
             ' member.
@@ -209,6 +205,10 @@ Namespace Model.Providers.Database
             objectData.Criteria = dr.Criteria
             objectData.FileTypeIsUsed = dr.FileTypeIsUsed
             objectData.FileTypeId = dr.FileTypeId
+            objectData.CustomFieldIsUsed = dr.CustomFieldIsUsed
+            objectData.CustomFieldType = dr.CustomFieldType
+            objectData.CustomFieldName = dr.CustomFieldName
+            objectData.CustomFieldValueId = dr.CustomFieldValueId
         End Sub
 
         Private Function CaseArchiveMappingLoadById_DR(ByVal id As Integer) As SqlDataReader
@@ -371,7 +371,7 @@ Namespace Model.Providers.Database
 
         End Class
         ''' <summary>
-        ''' This wrapper maps the single row of CaseArchiveMapping_LoadById. It covers only the
+        ''' This wrapper maps the single row of CaseArchiveMapping_LoadById. It covers the
         ''' columns the second FillProperties overload reads.
         ''' </summary>
         Private Class CaseArchiveMapping_LoadById
@@ -383,21 +383,25 @@ Namespace Model.Providers.Database
             Private _Criteria As Integer
             Private _FileTypeIsUsed As Integer
             Private _FileTypeId As Integer
+            Private _CustomFieldIsUsed As Integer
+            Private _CustomFieldType As Integer
+            Private _CustomFieldName As Integer
+            Private _CustomFieldValueId As Integer
 
             Public Sub New(dataReader As SqlDataReader)
                 MyBase.New(dataReader)
             End Sub
 
-            ''' <summary>
-            ''' Only five columns are looked up, so this wrapper needs no custom-field columns in
-            ''' the result set.
-            ''' </summary>
             Protected Overrides Sub GetOrdinal()
                 _Id = GartaNiaDB.SQLDataReader.GetOrdinal("Id")
                 _Name = GartaNiaDB.SQLDataReader.GetOrdinal("Name")
                 _Criteria = GartaNiaDB.SQLDataReader.GetOrdinal("Criteria")
                 _FileTypeIsUsed = GartaNiaDB.SQLDataReader.GetOrdinal("FileTypeIsUsed")
                 _FileTypeId = GartaNiaDB.SQLDataReader.GetOrdinal("FileTypeId")
+                _CustomFieldIsUsed = GartaNiaDB.SQLDataReader.GetOrdinal("CustomFieldIsUsed")
+                _CustomFieldType = GartaNiaDB.SQLDataReader.GetOrdinal("CustomFieldType")
+                _CustomFieldName = GartaNiaDB.SQLDataReader.GetOrdinal("CustomFieldName")
+                _CustomFieldValueId = GartaNiaDB.SQLDataReader.GetOrdinal("CustomFieldValueId")
             End Sub
 
             Public ReadOnly Property id() As Integer
@@ -430,6 +434,29 @@ Namespace Model.Providers.Database
                 End Get
             End Property
 
+            Public ReadOnly Property CustomFieldIsUsed() As Boolean
+                Get
+                    Return GartaNiaDB.GetBoolean(_CustomFieldIsUsed)
+                End Get
+            End Property
+
+            Public ReadOnly Property CustomFieldType() As GartaNia.Fundamentals.Enums.Designer.BaseFieldType
+                Get
+                    Return DirectCast(GartaNiaDB.GetInteger(_CustomFieldType), GartaNia.Fundamentals.Enums.Designer.BaseFieldType)
+                End Get
+            End Property
+
+            Public ReadOnly Property CustomFieldName() As String
+                Get
+                    Return GartaNiaDB.GetString(_CustomFieldName)
+                End Get
+            End Property
+
+            Public ReadOnly Property CustomFieldValueId() As Integer
+                Get
+                    Return GartaNiaDB.GetInteger(_CustomFieldValueId)
+                End Get
+            End Property
 
         End Class
 
