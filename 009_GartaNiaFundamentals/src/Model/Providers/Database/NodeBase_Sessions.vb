@@ -183,10 +183,8 @@ Namespace Model.Providers.Database
 					cm.Parameters.Add("@CreatedBy", SqlDbType.Int).Value = .CreatedBy
 					cm.Parameters.Add("@EditedBy", SqlDbType.Int).Value = .EditedBy
 					' Illegal XML characters are stripped before escaping, because XMLDecode later
-					' parses the stored text with InnerXml and would throw on them. The
-					' 500-character size applies to the escaped text, so "&" takes up five
-					' characters ("&amp;").
-					cm.Parameters.Add("@Subject", SqlDbType.NVarChar, 500).Value = XMLEncode(Gartania.StringHelperFunctions.String.RemoveIllegalXMLChars(.Subject))
+					' parses the stored text with InnerXml and would throw on them.
+					cm.Parameters.Add("@Subject", SqlDbType.NVarChar).Value = XMLEncode(Gartania.StringHelperFunctions.String.RemoveIllegalXMLChars(.Subject))
 					cm.Parameters.Add("@Body", SqlDbType.NVarChar).Value = XMLEncode(Gartania.StringHelperFunctions.String.RemoveIllegalXMLChars(.Body))
 					cm.Parameters.Add("@NoteProfileId", SqlDbType.Int).Value = .NoteProfileId
 					cm.Parameters.Add("@PublicAccess", SqlDbType.Int).Value = .PublicAccess
