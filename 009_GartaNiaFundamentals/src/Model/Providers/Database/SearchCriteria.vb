@@ -555,8 +555,9 @@ Namespace Model.Providers.Database
                 If .SearchCriteriaType = Fundamentals.Enums.SearchCriteriaType.Email OrElse ObjectData.IsSearchTemplate Then
                     .SearchPreference = ConvertStringToSearchUserPreferences(dr.SearchPreference, Name)
                     ' Copies the row's type onto the converted preferences, so the preferences
-                    ' object agrees with the criterion it was loaded for.
-                    .SearchPreference.SearchCriteriaType = .SearchCriteriaType
+                    ' object agrees with the criterion it was loaded for. A row whose text does not
+                    ' convert loads without preferences, as in the by-id load.
+                    If .SearchPreference IsNot Nothing Then .SearchPreference.SearchCriteriaType = .SearchCriteriaType
                 Else
                     .AddressBookSearchPreference = ConvertStringToABSearchUserPreferences(dr.SearchPreference)
                 End If
