@@ -278,6 +278,7 @@ Namespace Model.Providers.Database
                     ' At most 50 characters of FieldName are sent, because the parameter size is
                     ' fixed at 50.
                     .Add("@FieldName", SqlDbType.NVarChar, 50).Value = searchResultViewColumn.FieldName
+                    .Add("@Caption", SqlDbType.NVarChar, 100).Value = searchResultViewColumn.CaptionWithoutLabel
                     .Add("@Type", SqlDbType.Int).Value = searchResultViewColumn.Type
                     .Add("@Width", SqlDbType.Int).Value = searchResultViewColumn.Width
                     .Add("@Sorting", SqlDbType.Int).Value = searchResultViewColumn.Sorting
