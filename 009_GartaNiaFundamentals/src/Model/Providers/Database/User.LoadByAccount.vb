@@ -623,7 +623,7 @@ Partial Public Class User
     cmd.Parameters.Add("@password", SqlDbType.NVarChar, 255).Value = password
     cmd.Parameters.Add("@domain", SqlDbType.NVarChar, 255).Value = domain
     cmd.Parameters.Add("@checkEmailIfFailed", SqlDbType.Bit).Value = checkEmailIfFailed
-    cmd.Parameters.Add("@allowTemporaryPassword ", SqlDbType.Bit).Value = allowTemporaryPassword
+    cmd.Parameters.Add("@allowTemporaryPassword", SqlDbType.Bit).Value = allowTemporaryPassword
 
     cmd.CommandType = CommandType.StoredProcedure
     Conn.Open()

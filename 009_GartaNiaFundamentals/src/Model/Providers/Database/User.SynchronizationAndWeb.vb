@@ -26,7 +26,7 @@ Partial Public Class User
         sqlCommand.Parameters.Add("@account", SqlDbType.NVarChar, 255).Value = userAccount
         sqlCommand.Parameters.Add("@domain", SqlDbType.NVarChar, 255).Value = domain
         sqlCommand.Parameters.Add("@checkEmailIfFailed", SqlDbType.Bit).Value = checkEmailIfFailed
-        sqlCommand.Parameters.Add("@allowTemporaryPassword ", SqlDbType.Bit).Value = allowTemporaryPassword
+        sqlCommand.Parameters.Add("@allowTemporaryPassword", SqlDbType.Bit).Value = allowTemporaryPassword
 
         sqlCommand.CommandType = CommandType.StoredProcedure
         sqlConnection.Open()
