@@ -134,17 +134,17 @@ Public Class WorkflowInstanceNode
         End Try
     End Function
 
-    'Convert passed date to Sql date. If the date is less or larger than Sql min or max dates, if so, set min
+    'Convert passed date to Sql date. If the date is less or larger than Sql min or max dates, if so, set that
     'Sql date
     Private Function CheckAndConvertToUtc(ByVal value As Date, clientOffset As Integer) As Date
-        ' Values below MIN_DATE, and values above MAX_DATE, come back as MIN_DATE without any
-        ' offset applied.
+        ' Values below MIN_DATE come back as MIN_DATE, and values above MAX_DATE as MAX_DATE,
+        ' without any offset applied.
         Dim dateValue As Date = value
         If dateValue < GartaNia.Fundamentals.General.MIN_DATE Then
             Return GartaNia.Fundamentals.General.MIN_DATE
 
         ElseIf dateValue > GartaNia.Fundamentals.General.MAX_DATE Then
-            Return GartaNia.Fundamentals.General.MIN_DATE
+            Return GartaNia.Fundamentals.General.MAX_DATE
         End If
         ' A value exactly equal to MIN_DATE or MAX_DATE is returned unchanged. A boundary left at
         ' its limit is therefore not shifted outside the range. With an offset of -5, 14:00
