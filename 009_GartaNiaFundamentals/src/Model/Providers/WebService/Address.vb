@@ -82,7 +82,7 @@ Namespace Model.Providers.WebService
 			_Request.Parameters.Add("TableId", tableId)
 			_Request.Parameters.Add("RecordId", recordId)
 
-			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(Enums.Job.Address_Model_LoadByParent, _Request)
+			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(Enums.Job.Address_LoadPrimaryByContactId, _Request)
 
 			If _Response.ServerReturnedNull = True Then Return Nothing
 			' The reply is read as a single address element rather than a list.
