@@ -125,7 +125,7 @@ Namespace Model.Providers.WebService
 			_Request.Parameters.Add("TableId", tableId)
 			_Request.Parameters.Add("RecordId", recordId)
 
-			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(Enums.Job.EmailAddress_Model_LoadByParent, _Request)
+			Dim _Response As Provider.Response = Me.WebServiceProvider.Execute(Enums.Job.EmailAddress_LoadPrimaryByContactId, _Request)
 
 			If _Response.ServerReturnedNull = True Then Return Nothing
 			Return Model.Users.EmailAddress.FromXml(Me.Provider, _Response.ToXmlElement)
