@@ -112,7 +112,7 @@ Namespace Model.Providers.WebService
         Public Overrides Function LoadByStatus(statusPattern As Message.StatusEnum) As GartaNiaObjectList(Of Message)
             Dim request As New Provider.Request
             request.Parameters.Add("statusPattern", CInt(statusPattern))
-            Dim response As Provider.Response = Me.WebServiceProvider.Execute(Enums.Job.LoadMessagesByShipmentId, request)
+            Dim response As Provider.Response = Me.WebServiceProvider.Execute(Enums.Job.DigitalPost_Message_LoadByStatus, request)
             If response.ServerReturnedNull Then Return New GartaNiaObjectList(Of Message)()
             Return GartaNiaObjectList(Of Message).FromXmlString(Me.Provider.DigitalPostMessage, response.ToString())
         End Function
