@@ -42,6 +42,7 @@ Namespace Model.Providers.Webservice.Agenda
         Public Overrides Function LoadByParent(parentId As Integer, parentType As Enums.NodeType) As Model.GartaNiaObjectList(Of Model.Agenda.AgendaNote)
             Dim request As New Provider.Request()
             request.Parameters.Add("parentId", parentId)
+            request.Parameters.Add("parentType", parentType)
             Dim response As Provider.Response = WebServiceProvider.Execute(Enums.Job.AgendaNoteLoadByParentId, request)
 
             ' A null reply gives Nothing, not an empty list.
