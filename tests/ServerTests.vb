@@ -139,4 +139,14 @@ Public Class ServerTests
         Assert.False(provider.IsAdmin)
     End Sub
 
+    ''' <summary>
+    ''' The link to an organisational unit folder names the folder's table, so it opens that folder.
+    ''' </summary>
+    <Fact>
+    Public Sub OUFolderLinkNamesTheFolderTable()
+        Dim provider = Providers.WebService.Provider.Create(Session.WebServiceSession.Create())
+        Users.User.LoadByPassword(provider, "demo", "demo", "")
+        Assert.EndsWith("/dnolink.aspx?tableId=" & CInt(TableId.OUFolder) & "&itemNumber=10&action=Locate", OUFolder.CreateLinkToDNO(provider, 10, TypeDNOShortcutAction.Locate))
+    End Sub
+
 End Class

@@ -31,9 +31,8 @@ Public Class OUFolder
                 ' path is just the page name.
                 Dim indexOfLastDevider As Integer = webServerUrl.LastIndexOf("/"c)
                 Dim pathToStandardRequest As String = webServerUrl.Substring(0, indexOfLastDevider + 1) & "dnolink.aspx"
-                ' The table id is always ExtractionInfo, whatever the folder holds; the action is
-                ' sent by its enum name.
-                Return String.Format("{0}?tableId={1}&itemNumber={2}&action={3}", pathToStandardRequest, CInt(TableId.ExtractionInfo).ToString(), OUFolder.OUFolderId.ToString, action.ToString)
+                ' The table id is that of the OU folders; the action is sent by its enum name.
+                Return String.Format("{0}?tableId={1}&itemNumber={2}&action={3}", pathToStandardRequest, CInt(TableId.OUFolder).ToString(), OUFolder.OUFolderId.ToString, action.ToString)
             End If
         End If
         ' An unknown folder or an empty server URL gives an empty string rather than an exception.
