@@ -200,7 +200,7 @@ Public Class AddinTests
         UseSingleSignOn()
         Dim output = RunHost("--reply-to-file", "100", SaveButtonId)
         Assert.DoesNotContain("Dialog LoginForm", output)
-        Assert.Matches("User_LoadByAccount \(\d+\) account=" & Text.RegularExpressions.Regex.Escape(Environment.UserName) & " ", ServerOutput)
+        Assert.Matches("User_Model_LoadByAccountAndDomain \(\d+\) account=" & Text.RegularExpressions.Regex.Escape(Environment.UserName) & " ", ServerOutput)
         Assert.Contains("Click """ & SaveButtonId & """: OnClick raised", output)
         Assert.Contains("Dialog ImportEMail", output)
 
@@ -480,7 +480,7 @@ Public Class AddinTests
         Dim output = RunHost("--word", "--open", _template, "--login", Account, Password, SigningButtonId)
         Assert.Contains("Dialog LoginForm", output)
         Assert.Contains("Add-in load error: none", output)
-        Assert.Contains("User_LoadByAccount", ServerOutput)
+        Assert.Contains("User_Model_LoadByAccountAndDomain", ServerOutput)
         Assert.Contains("LoadCheckedOutDocuments", ServerOutput)
         Assert.Contains("Click """ & SigningButtonId & """: OnClick raised", output)
         Assert.Contains("Task pane GartaNia.Client.OutlookComAddIn.SigningADXWordTaskPane: shown", output)

@@ -1,6 +1,6 @@
 ' Stands in for the jobs of the GartaNia application server that the Office add-in (014 + 015)
-' sends: the login form loads the user of the account it was given (User_LoadByAccount with account
-' and domain), and once logged on the add-in loads the documents checked out to the user (each with
+' sends: the login form loads the user of the account it was given (User_Model_LoadByAccountAndDomain
+' with account and domain), and once logged on the add-in loads the documents checked out to the user (each with
 ' the path of its copy on the client, to find which one Word or Excel is editing), a configuration
 ' of the server by its type, the automatic file creations of the integrations and the signers'
 ' role types (the signing pane). Its ribbon's document jobs: the usage it logs (most recently used),

@@ -84,7 +84,7 @@ Partial Public Class JobHandler
                 ' A session is a signed-in user's: calls before a log-in (the log-in form's look-up of the
                 ' Windows account) open none, nor do a user's calls after its log-out (the client's last
                 ' saves) until it logs in again.
-                If name = "User_LoadByAccount" Then _LoggedOutUsers.Remove(caller.UserName.ToLowerInvariant())
+                If name = "User_Model_LoadByAccountAndDomain" Then _LoggedOutUsers.Remove(caller.UserName.ToLowerInvariant())
                 If Not String.IsNullOrEmpty(caller.InstanceGuid) AndAlso Not String.IsNullOrEmpty(caller.UserName) AndAlso Not _LoggedOutUsers.Contains(caller.UserName.ToLowerInvariant()) Then
                     _Sessions(caller.InstanceGuid) = DateTime.Now
                     _SessionUsers(caller.InstanceGuid) = caller.UserName.ToLowerInvariant()
@@ -147,9 +147,10 @@ Partial Public Class JobHandler
             Case "User_LoadById"
                 Return ObjectAnswer(_Data.FindUser("userId", Argument(p, "userId")))
             Case "User_LoadByAccount"
-                ' By account alone (userAccount), or by account and domain (JobHandler.Addin.vb).
-                If p.ContainsKey("account") Then Return ObjectAnswer(FindUserByAccountAndDomain(Argument(p, "account"), Argument(p, "domain")))
                 Return ObjectAnswer(_Data.FindUser("account", Argument(p, "userAccount")))
+            Case "User_Model_LoadByAccountAndDomain"
+                ' By account and domain (JobHandler.Addin.vb).
+                Return ObjectAnswer(FindUserByAccountAndDomain(Argument(p, "account"), Argument(p, "domain")))
             Case "User_LoadBySID"
                 Return ObjectAnswer(_Data.FindUser("sid", Argument(p, "sid")))
             Case "User_SetPassword"

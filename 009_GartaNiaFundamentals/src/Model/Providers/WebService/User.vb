@@ -340,7 +340,7 @@ Namespace Model.Providers.WebService
             Dim request As New Provider.Request
             request.Parameters.Add("account", account)
             request.Parameters.Add("domain", domain)
-            Dim response As Provider.Response = WebServiceProvider.Execute(Job.User_LoadByAccount, request)
+            Dim response As Provider.Response = WebServiceProvider.Execute(Job.User_Model_LoadByAccountAndDomain, request)
             If response.ServerReturnedNull Then
                 Return Nothing
             Else
