@@ -217,6 +217,23 @@ Public Class FundamentalsModelTests
         Assert.True(read.UseInSearch)
     End Sub
 
+    ' A saved search filter's date field in the older layout, its dates as attributes and no
+    ' searchFilterDate inside, loads with those dates.
+    <Fact>
+    Public Sub MetaFormsFilterReadsADateFieldOfTheOlderLayout()
+        Dim provider = Model.Providers.WebService.Provider.Create(Model.Session.WebServiceSession.Create())
+        Dim document As New System.Xml.XmlDocument()
+        document.AppendChild(document.CreateElement("filter"))
+        Dim element = New Model.MetaForms.Field(provider, Enums.Designer.BaseFieldType.ShortDateTime) With {.Name = "Due"}.ToXml(document.DocumentElement)
+        element.SetAttribute("startDate", "2026-03-02T08:00:00Z")
+        element.SetAttribute("endDate", "2026-03-09T08:00:00Z")
+        element.SetAttribute("dateInterval", "-1")
+        Dim read = Model.SearchFilter.SearchFilterMetaForms.FromXml(provider, document.DocumentElement)
+        Dim period = Assert.IsType(Of Model.SearchFilter.SearchFilterDate)(read.FieldDictionary.Values.Single()).CustomTimePeriod
+        Assert.Equal(New Date(2026, 3, 2, 8, 0, 0, DateTimeKind.Utc).ToLocalTime(), period.FixedDateFrom)
+        Assert.Equal(New Date(2026, 3, 9, 8, 0, 0, DateTimeKind.Utc).ToLocalTime(), period.FixedDateTo)
+    End Sub
+
     <Fact>
     Public Sub InvoiceApprovalNotificationReadsAsATaskWithItsCreatorName()
         Dim provider = Model.Providers.WebService.Provider.Create(Model.Session.WebServiceSession.Create())

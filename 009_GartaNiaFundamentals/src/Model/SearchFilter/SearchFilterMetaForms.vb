@@ -663,6 +663,7 @@ Namespace Model.SearchFilter
 						Case BaseFieldType.ShortDateTime
 							Dim filterDate = SearchFilterDate.FromXml(provider, node, "searchFilterDate")
 							If filterDate Is Nothing Then
+								filterDate = New SearchFilterDate(provider)
 								'old style
 								If node.Attributes("startDate") IsNot Nothing AndAlso
 									node.Attributes("endDate") IsNot Nothing AndAlso
