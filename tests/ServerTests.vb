@@ -139,4 +139,24 @@ Public Class ServerTests
         Assert.False(provider.IsAdmin)
     End Sub
 
+    ''' <summary>
+    ''' The link to an organisational unit folder names the folder's table, so it opens that folder.
+    ''' </summary>
+    <Fact>
+    Public Sub OUFolderLinkNamesTheFolderTable()
+        Dim provider = Providers.WebService.Provider.Create(Session.WebServiceSession.Create())
+        Users.User.LoadByPassword(provider, "demo", "demo", "")
+        Assert.EndsWith("/dnolink.aspx?tableId=" & CInt(TableId.OUFolder) & "&itemNumber=10&action=Locate", OUFolder.CreateLinkToDNO(provider, 10, TypeDNOShortcutAction.Locate))
+    End Sub
+
+    ''' <summary>
+    ''' A user is found by account and domain; one kept without a domain is found from any domain.
+    ''' </summary>
+    <Fact>
+    Public Sub UserIsFoundByAccountAndDomain()
+        Dim provider = Providers.WebService.Provider.Create(Session.WebServiceSession.Create())
+        Users.User.LoadByPassword(provider, "demo", "demo", "")
+        Assert.Equal(2, Users.User.LoadByAccountAndDomain(provider, "second", "WORKGROUP").UserId)
+    End Sub
+
 End Class
