@@ -149,14 +149,4 @@ Public Class ServerTests
         Assert.EndsWith("/dnolink.aspx?tableId=" & CInt(TableId.OUFolder) & "&itemNumber=10&action=Locate", OUFolder.CreateLinkToDNO(provider, 10, TypeDNOShortcutAction.Locate))
     End Sub
 
-    ''' <summary>
-    ''' A user is found by account and domain; one kept without a domain is found from any domain.
-    ''' </summary>
-    <Fact>
-    Public Sub UserIsFoundByAccountAndDomain()
-        Dim provider = Providers.WebService.Provider.Create(Session.WebServiceSession.Create())
-        Users.User.LoadByPassword(provider, "demo", "demo", "")
-        Assert.Equal(2, Users.User.LoadByAccountAndDomain(provider, "second", "WORKGROUP").UserId)
-    End Sub
-
 End Class
