@@ -293,6 +293,20 @@ Public Class FundamentalsModelTests
         Assert.Equal("Old-Pass", read.Password)
     End Sub
 
+    ' A shortcut list read from XML keeps what each document and file shortcut points to.
+    <Fact>
+    Public Sub ShortcutListReadsBackWhatEachShortcutPointsTo()
+        Dim written As New Xml.XmlDocument()
+        written.LoadXml("<shortCuts />")
+        Dim document As New Objects.DocumentShortCut() With {.ShortCutId = 7, .NodeId = 2, .NodeType = NodeType.File, .TableId = TableId.Document, .RecordID = 101}
+        document.ToXML(written.DocumentElement)
+        Dim file As New Objects.FileShortCut() With {.ShortCutId = 8, .NodeId = 3, .TableId = TableId.File, .RecordID = 55}
+        file.ToXML(written.DocumentElement)
+        Dim read As New Objects.ShortCutList(written.DocumentElement)
+        Assert.Equal({101, 55}, read.Select(Function(s) s.RecordID))
+        Assert.Equal({7, 8}, read.Select(Function(s) s.ShortCutId))
+    End Sub
+
     ' A text's active-version tag takes the document's active version, not its number.
     <Fact>
     Public Sub ActiveVersionTagTakesTheActiveVersion()

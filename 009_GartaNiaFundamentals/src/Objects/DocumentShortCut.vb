@@ -9,7 +9,7 @@ Public Class DocumentShortCut
 
     End Sub
     Public Sub New(ByVal currentElement As System.Xml.XmlElement)
-        MyClass.New()
+        MyBase.New(currentElement)
     End Sub
 End Class
 End Namespace

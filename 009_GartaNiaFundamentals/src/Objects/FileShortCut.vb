@@ -8,7 +8,7 @@ Public Class FileShortCut
     Public Sub New()
     End Sub
     Public Sub New(ByVal currentElement As System.Xml.XmlElement)
-        MyClass.New()
+        MyBase.New(currentElement)
     End Sub
 End Class
 End Namespace

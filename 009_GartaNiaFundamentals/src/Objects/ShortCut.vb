@@ -114,7 +114,7 @@ Public Class ShortCutList
             ' attribute, or one with a non-numeric TableId, which throws NullReferenceException or
             ' InvalidCastException instead.
             For Each element As System.Xml.XmlElement In xmlElement.ChildNodes
-                Select Case CInt(element.Attributes.Item("TableId").Value)
+                Select Case CInt(element.Attributes.ItemOf("TableId").Value)
 
 
                     ' For example, a child whose TableId equals Enums.TableId.Document becomes a
