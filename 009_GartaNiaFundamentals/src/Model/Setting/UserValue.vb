@@ -47,8 +47,8 @@ Namespace Model.Setting
       'do nothing
     End Sub
 
-    Public Overloads Function Clone() As DoubleValue
-      Return CType(MyBase.Clone, DoubleValue)
+    Public Overloads Function Clone() As UserValue
+      Return CType(MyBase.Clone, UserValue)
     End Function
   End Class
 End Namespace
