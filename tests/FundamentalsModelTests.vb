@@ -377,4 +377,14 @@ Public Class FundamentalsModelTests
         Assert.IsType(Of Model.Permission.OrganizationalFunction)(Model.Permission.[Function].FromXml(provider, element))
     End Sub
 
+    ' A property set saved with its contact group loads with that group and its values.
+    <Fact>
+    Public Sub OpenXmlPropertySetKeepsItsContactGroupThroughItsXml()
+        Dim saved As New OpenXmlPropertySet With {.Contact = New OpenXmlContactProperties With {.CustomPropertyNames = {"Phone"}, .CustomPropertyValues = {"555"}}}
+        Dim written As New Xml.XmlDocument()
+        written.LoadXml(saved.ToXmlString())
+        Dim read = OpenXmlPropertySet.FromXml(CType(written.DocumentElement.FirstChild, Xml.XmlElement))
+        Assert.Equal({"555"}, read.Contact.CustomPropertyValues)
+    End Sub
+
 End Class

@@ -28,11 +28,11 @@ Public Class OpenXmlPropertiesBase
 	End Function
 
 	''' <summary>
-	''' Shadows the instance FromXml with a factory that returns a new object rather than
-	''' filling an existing one.
+	''' Shadows the instance FromXml with a factory that returns a new object of the group type T
+	''' rather than filling an existing one.
 	''' </summary>
-	Public Shared Shadows Function FromXml(ByVal currentElement As XmlElement) As OpenXmlPropertiesBase
-		Return New OpenXmlPropertiesBase With {
+	Public Shared Shadows Function FromXml(Of T As {OpenXmlPropertiesBase, New})(ByVal currentElement As XmlElement) As T
+		Return New T With {
 			.CustomPropertyNames = GetStringArrayFromXml(currentElement, "CustomPropertyNames"),
 			.CustomPropertyValues = GetStringArrayFromXml(currentElement, "CustomPropertyValues"),
 			.StandardPropertyNames = GetStringArrayFromXml(currentElement, "StandardPropertyNames"),
@@ -41,16 +41,17 @@ Public Class OpenXmlPropertiesBase
 	End Function
 
 	''' <summary>
-	''' Returns the first direct child element whose qualified name equals name exactly. Text
-	''' and comment nodes are skipped, and Nothing means there is no such child.
+	''' Reads the group from the first direct child element whose qualified name equals name
+	''' exactly, out of the element named after T that ToXml(parentElement, name) writes inside it.
+	''' Text and comment nodes are skipped, and Nothing means there is no such child.
 	''' </summary>
-	Public Shared Shadows Function FromXml(ByVal parentElement As XmlElement, name As String) As OpenXmlPropertiesBase
+	Public Shared Shadows Function FromXml(Of T As {OpenXmlPropertiesBase, New})(ByVal parentElement As XmlElement, name As String) As T
 		If (parentElement.HasChildNodes) Then
 			For Each child As XmlNode In parentElement.ChildNodes
 				If child.Name = name Then
 					Dim currentElement As XmlElement = TryCast(child, XmlElement)
 					If Not currentElement Is Nothing Then
-						Return FromXml(currentElement)
+						Return FromXml(Of T)(currentElement(GetType(T).Name))
 					End If
 				End If
 			Next

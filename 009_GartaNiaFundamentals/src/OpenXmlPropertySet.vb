@@ -189,16 +189,16 @@ Public Class OpenXmlPropertySet
 			' Item returns the first child element with that name, so each group is read only
 			' when such a child exists.
 			If (Not currentElement.Item("contact") Is Nothing) Then
-				.Contact = TryCast(OpenXmlPropertiesBase.FromXml(currentElement, "contact"), OpenXmlContactProperties)
+				.Contact = OpenXmlPropertiesBase.FromXml(Of OpenXmlContactProperties)(currentElement, "contact")
 			End If
 			If (Not currentElement.Item("document") Is Nothing) Then
-				.Document = TryCast(OpenXmlPropertiesBase.FromXml(currentElement, "document"), OpenXmlDocumentProperties)
+				.Document = OpenXmlPropertiesBase.FromXml(Of OpenXmlDocumentProperties)(currentElement, "document")
 			End If
 			If (Not currentElement.Item("file") Is Nothing) Then
-				.File = TryCast(OpenXmlPropertiesBase.FromXml(currentElement, "file"), OpenXmlFileProperties)
+				.File = OpenXmlPropertiesBase.FromXml(Of OpenXmlFileProperties)(currentElement, "file")
 			End If
 			If (Not currentElement.Item("organizationalUnit") Is Nothing) Then
-				.OrganizationalUnit = TryCast(OpenXmlPropertiesBase.FromXml(currentElement, "organizationalUnit"), OpenXmlOrganizationalUnitProperties)
+				.OrganizationalUnit = OpenXmlPropertiesBase.FromXml(Of OpenXmlOrganizationalUnitProperties)(currentElement, "organizationalUnit")
 			End If
 
 			' The arrays are read whether or not they were saved; what an absent array yields
