@@ -137,4 +137,14 @@ Public Class LibrariesTests
         Assert.Equal("Agenda", meeting.Body.Trim())
     End Sub
 
+    ' The mail for a completed action whose action is not found still shows its first row.
+    <Fact>
+    Public Sub CompletedActionMailShowsItsFirstRowWithoutAnAction()
+        Dim provider = GartaNia.Fundamentals.Model.Providers.WebService.Provider.Create(GartaNia.Fundamentals.Model.Session.WebServiceSession.Create())
+        Dim flow = GartaNia.Fundamentals.Model.DocumentFlow.Create(provider)
+        flow.DocumentFlowId = 7
+        Dim mail As New Gartania.EmailHelperFunctions.EmailDocumentFlowActionCompleted(GartaNia.Fundamentals.Model.Users.UserInformation.Create(provider), flow, Nothing, Nothing, "http://server/gartania/")
+        Assert.Contains(GartaNia.Fundamentals.Label.GetLabel("@DocumentFlow_ClickToView", 0), mail.RenderToString())
+    End Sub
+
 End Class

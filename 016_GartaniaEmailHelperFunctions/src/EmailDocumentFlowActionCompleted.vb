@@ -113,7 +113,7 @@ Public Class EmailDocumentFlowActionCompleted
                 documentFlowAction = DocumentFlowActionDict(DocumentFlow.DocumentFlowId)
             End If
 
-            ' When no action is found the body element stays empty and CounterRows is unchanged.
+            ' When no action is found the body shows only the first row and CounterRows is unchanged.
             If documentFlowAction IsNot Nothing Then
 
                 Tblr = New HtmlTableRow
@@ -153,10 +153,10 @@ Public Class EmailDocumentFlowActionCompleted
                 MainTableRow.AddCell(MainTableCell)
                 MainTable.AddRow(MainTableRow)
 
-                ' -- Add
-                BodyElement.Children.Add(MainTable)
-
             End If
+
+            ' -- Add
+            BodyElement.Children.Add(MainTable)
 
         End If
     End Sub
