@@ -66,14 +66,14 @@ Public Class CreateTaskForUser
     Public Property WhatToSend As Fundamentals.Enums.Workflow.GartaniaEmailAttachmentType
         Get
             Dim item = TaskTypeComboBoxEx.SelectedItem
-            If item Is Nothing Then
+            If Not TypeOf item Is Fundamentals.ComboBoxItem(Of Fundamentals.Enums.Workflow.GartaniaEmailAttachmentType) Then
                 Return Fundamentals.Enums.Workflow.GartaniaEmailAttachmentType.None
             Else
                 Return CType(item, Fundamentals.ComboBoxItem(Of Fundamentals.Enums.Workflow.GartaniaEmailAttachmentType)).Value
             End If
         End Get
         Set
-            For Each contentType As Fundamentals.ComboBoxItem(Of Fundamentals.Enums.Workflow.GartaniaEmailAttachmentType) In TaskTypeComboBoxEx.Items
+            For Each contentType As Fundamentals.ComboBoxItem(Of Fundamentals.Enums.Workflow.GartaniaEmailAttachmentType) In TaskTypeComboBoxEx.Items.OfType(Of Fundamentals.ComboBoxItem(Of Fundamentals.Enums.Workflow.GartaniaEmailAttachmentType))()
                 If contentType.Value = Value Then
                     TaskTypeComboBoxEx.SelectedItem = contentType
                     Exit For
