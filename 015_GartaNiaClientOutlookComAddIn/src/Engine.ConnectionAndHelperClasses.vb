@@ -425,7 +425,7 @@ Public Class InitializeAddIn
         ' Assigning a new worker to the WithEvents field attaches the DoWork handler declared
         ' with Handles.
         If [async] Then
-            If BackgroundWorker Is Nothing OrElse BackgroundWorker.IsBusy = False Then
+            If ServerCheckBackgroundWorker Is Nothing OrElse ServerCheckBackgroundWorker.IsBusy = False Then
                 ServerCheckBackgroundWorker = New System.ComponentModel.BackgroundWorker()
                 ServerCheckBackgroundWorker.WorkerReportsProgress = False
                 ServerCheckBackgroundWorker.RunWorkerAsync()
