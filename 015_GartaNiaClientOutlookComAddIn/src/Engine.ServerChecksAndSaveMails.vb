@@ -586,9 +586,8 @@ Partial Public Class Engine
     End Sub
 
     ''' <summary>
-    ''' Only the first mail is passed to SaveMail; for the rest anyMessage stays empty, so they are
-    ''' always added to the result. A failing mail is left out and its message is appended with ";
-    ''' ", e.g. "text; ".
+    ''' Each mail is passed to SaveMail, the first with the LDAP check. A failing mail is left out and
+    ''' its message is appended with "; ", e.g. "text; ".
     ''' </summary>
     Private Function SaveMails(ByVal email As Fundamentals.Model.GartaNiaObjectList(Of OutlookMail), ByRef errorMessage As String) As Fundamentals.Model.GartaNiaObjectList(Of OutlookMail)
 
@@ -597,11 +596,9 @@ Partial Public Class Engine
         Dim isFirst As Boolean = True
         For Each ma As OutlookMail In email
             Dim anyMessage As String = ""
-            If isFirst Then
-                ma.SaveMail(Me.OutlookApp, isFirst, anyMessage)
-                Track("SaveMails. ErrorMessageItem: " + anyMessage)
-                isFirst = False
-            End If
+            ma.SaveMail(Me.OutlookApp, isFirst, anyMessage)
+            Track("SaveMails. ErrorMessageItem: " + anyMessage)
+            isFirst = False
             If String.IsNullOrEmpty(anyMessage) Then
                 result.Add(ma)
             Else
