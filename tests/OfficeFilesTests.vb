@@ -99,6 +99,22 @@ Public Class OfficeFilesTests
         Assert.Equal({"A1=1", "A2=9"}, ColumnAAfterTwoGridMerges("<grid/>"))
     End Sub
 
+    ''' <summary>037: a merge field given a web address as a hyperlink links to that address.</summary>
+    <Fact>
+    Public Sub HyperlinkMergedIntoADocxLinksToItsWebAddress()
+        Dim docxPath = TempFile(".docx")
+        WriteDocx(docxPath, New Body(New Paragraph(New Run(New FieldChar With {.FieldCharType = FieldCharValues.Begin}),
+            New Run(New FieldCode(" MERGEFIELD Link \* MERGEFORMAT ")), New Run(New FieldChar With {.FieldCharType = FieldCharValues.Separate}),
+            New Run(New Text("«Link»")), New Run(New FieldChar With {.FieldCharType = FieldCharValues.End}))))
+        Call New GartaNia.Office2007merge.DocxDocument(docxPath, New GartaNia.Fundamentals.OpenXmlPropertySet With {
+            .PerformMerge = True, .MergeNames = {"Link"}, .MergeValues = {"https://www.example.com/"},
+            .MergeValueTypes = {GartaNia.Fundamentals.Enums.MergeValueType.Text_Hyperlink}}).Merge()
+        Using wordDoc = WordprocessingDocument.Open(docxPath, False)
+            Dim link = wordDoc.MainDocumentPart.Document.Descendants(Of Hyperlink)().Single()
+            Assert.Equal("https://www.example.com/", wordDoc.MainDocumentPart.HyperlinkRelationships.SingleOrDefault(Function(r) r.Id = link.Id?.Value)?.Uri.ToString())
+        End Using
+    End Sub
+
     ''' <summary>
     ''' 026: Word, Excel, mail, picture and PDF files become PDFs (a PDF is its own); each PDF has
     ''' the pages and text of its source.

@@ -12,13 +12,15 @@ Namespace Office2007merge
 
 #Region "InsertTextRunAfterRun helper methods"
 
-        Private Function CreateHyperlink(ByVal mergeHyperlink As GartaNia.Fundamentals.Model.Merge.Hyperlink) As DocumentFormat.OpenXml.Wordprocessing.Hyperlink
+        Private Function CreateHyperlink(ByVal mergeHyperlink As GartaNia.Fundamentals.Model.Merge.Hyperlink, ByVal part As OpenXmlPart) As DocumentFormat.OpenXml.Wordprocessing.Hyperlink
             Dim linkRun = New Run(New Text(mergeHyperlink.HyperlinkText))
             Dim newHyperlink = New DocumentFormat.OpenXml.Wordprocessing.Hyperlink(linkRun)
-            ' No relationship id is set, so the link points to the anchor and document location,
-            ' not to an external relationship.
-            newHyperlink.Anchor = mergeHyperlink.HyperlinkText
-            newHyperlink.DocLocation = mergeHyperlink.Url
+            ' The link opens its address through an external relationship of the part that will
+            ' hold it (the main document, a header or a footer). An empty address leaves the link
+            ' without a target.
+            If Not String.IsNullOrEmpty(mergeHyperlink.Url) Then
+                newHyperlink.Id = part.AddHyperlinkRelationship(New Uri(mergeHyperlink.Url, UriKind.RelativeOrAbsolute), True).Id
+            End If
             Return newHyperlink
         End Function
 

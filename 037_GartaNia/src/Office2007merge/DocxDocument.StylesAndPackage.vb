@@ -208,7 +208,7 @@ Namespace Office2007merge
             End If
             For i As Integer = 0 To links.Count - 1
                 If i > 0 Then items.Add(New DocumentFormat.OpenXml.Wordprocessing.Run(New DocumentFormat.OpenXml.Wordprocessing.Break()))
-                Dim link = CreateHyperlink(links(i))
+                Dim link = CreateHyperlink(links(i), insParagraph.Ancestors(Of DocumentFormat.OpenXml.OpenXmlPartRootElement)().First().OpenXmlPart)
                 Dim linkRun = link.GetFirstChild(Of DocumentFormat.OpenXml.Wordprocessing.Run)()
                 Dim rp = If(runProperties IsNot Nothing, CType(runProperties.Clone(), DocumentFormat.OpenXml.Wordprocessing.RunProperties), New DocumentFormat.OpenXml.Wordprocessing.RunProperties())
                 rp.RunStyle = New DocumentFormat.OpenXml.Wordprocessing.RunStyle() With {.Val = hyperlinkStyleId}
