@@ -293,6 +293,20 @@ Public Class FundamentalsModelTests
         Assert.Equal("Old-Pass", read.Password)
     End Sub
 
+    ' A shortcut list read from XML keeps what each document and file shortcut points to.
+    <Fact>
+    Public Sub ShortcutListReadsBackWhatEachShortcutPointsTo()
+        Dim written As New Xml.XmlDocument()
+        written.LoadXml("<shortCuts />")
+        Dim document As New Objects.DocumentShortCut() With {.ShortCutId = 7, .NodeId = 2, .NodeType = NodeType.File, .TableId = TableId.Document, .RecordID = 101}
+        document.ToXML(written.DocumentElement)
+        Dim file As New Objects.FileShortCut() With {.ShortCutId = 8, .NodeId = 3, .TableId = TableId.File, .RecordID = 55}
+        file.ToXML(written.DocumentElement)
+        Dim read As New Objects.ShortCutList(written.DocumentElement)
+        Assert.Equal({101, 55}, read.Select(Function(s) s.RecordID))
+        Assert.Equal({7, 8}, read.Select(Function(s) s.ShortCutId))
+    End Sub
+
     ' A text's active-version tag takes the document's active version, not its number.
     <Fact>
     Public Sub ActiveVersionTagTakesTheActiveVersion()
@@ -375,6 +389,16 @@ Public Class FundamentalsModelTests
         written.LoadXml("<functions />")
         Dim element = Model.Permission.OrganizationalFunction.Create(provider, Enums.Function.Document_View).ToXml(written.DocumentElement)
         Assert.IsType(Of Model.Permission.OrganizationalFunction)(Model.Permission.[Function].FromXml(provider, element))
+    End Sub
+
+    ' A property set saved with its contact group loads with that group and its values.
+    <Fact>
+    Public Sub OpenXmlPropertySetKeepsItsContactGroupThroughItsXml()
+        Dim saved As New OpenXmlPropertySet With {.Contact = New OpenXmlContactProperties With {.CustomPropertyNames = {"Phone"}, .CustomPropertyValues = {"555"}}}
+        Dim written As New Xml.XmlDocument()
+        written.LoadXml(saved.ToXmlString())
+        Dim read = OpenXmlPropertySet.FromXml(CType(written.DocumentElement.FirstChild, Xml.XmlElement))
+        Assert.Equal({"555"}, read.Contact.CustomPropertyValues)
     End Sub
 
 End Class
